@@ -1,0 +1,3 @@
+Public Class nodeRestrain
+
+End Class

@@ -1,0 +1,71 @@
+Namespace DEEPEX2014
+Partial Class FRM_3DWaleSegment
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents GRB_Act As System.Windows.Forms.GroupBox
+    Friend WithEvents CHK_userAct As System.Windows.Forms.CheckBox
+    Friend WithEvents DGR_ACT As System.Windows.Forms.DataGridView
+    Friend WithEvents COL_ACT As System.Windows.Forms.DataGridViewCheckBoxColumn
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents BTN_ShowCalcs As System.Windows.Forms.Button
+    Friend WithEvents BTNCancel As System.Windows.Forms.Button
+    Friend WithEvents BTNOk As System.Windows.Forms.Button
+    Friend WithEvents Panel6 As Elegant.Ui.Panel
+    Friend WithEvents TXT_Name As Elegant.Ui.TextBox
+    Friend WithEvents LabelName As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Z As System.Windows.Forms.TextBox
+    Friend WithEvents LAB_L3 As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents CBX_GNode1 As Elegant.Ui.ComboBox
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents CBX_GNode2 As Elegant.Ui.ComboBox
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents CBX_WallPerimeter As Elegant.Ui.ComboBox
+    Friend WithEvents CHK_AutoZ As Elegant.Ui.CheckBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents CBX_SUP As Elegant.Ui.ComboBox
+    Friend WithEvents CHK_FollowWallPerimeter As Elegant.Ui.CheckBox
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents CBX_WalerSection As Elegant.Ui.ComboBox
+    Friend WithEvents BTN_EditSection As System.Windows.Forms.Button
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents CBX_WallSegment As Elegant.Ui.ComboBox
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents CBX_EndWaler As Elegant.Ui.ComboBox
+    Friend WithEvents CBX_StartWaler As Elegant.Ui.ComboBox
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents CHK_UseLoadingPatterns As System.Windows.Forms.CheckBox
+    Friend WithEvents PAN_LD As System.Windows.Forms.Panel
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents LST As System.Windows.Forms.ListBox
+    Friend WithEvents GRB_LoadPattern As System.Windows.Forms.GroupBox
+    Friend WithEvents TXT_L2 As System.Windows.Forms.TextBox
+    Friend WithEvents TXT_L1 As System.Windows.Forms.TextBox
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents LAB_L1 As System.Windows.Forms.Label
+    Friend WithEvents LAB_L2 As System.Windows.Forms.Label
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents CBX_DS2 As Elegant.Ui.ComboBox
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents CBX_SP2 As Elegant.Ui.ComboBox
+    Friend WithEvents BTN_ADD As Elegant.Ui.Button
+    Friend WithEvents BTN_DEL As Elegant.Ui.Button
+    Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
+    Friend WithEvents ErrorProvider1 As System.Windows.Forms.ErrorProvider
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents PAN_Ly As System.Windows.Forms.Panel
+    Friend WithEvents TXT_LyUser As System.Windows.Forms.TextBox
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents LAB_L10 As System.Windows.Forms.Label
+    Friend WithEvents CBX_VerticalSpacingOpt As System.Windows.Forms.ComboBox
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents CHK_ApplyToAll As System.Windows.Forms.CheckBox
+    Friend WithEvents CHK_IsCap As System.Windows.Forms.CheckBox
+End Class
+End Namespace

@@ -1,0 +1,74 @@
+Namespace DEEPEX2014
+Partial Class FRM_3DWaleSegment
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents BTN_EDIT_HYD As System.Windows.Forms.Button
+    Friend WithEvents TabPage4 As System.Windows.Forms.TabPage
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Lstandard As System.Windows.Forms.TextBox
+    Friend WithEvents LAB_L11 As System.Windows.Forms.Label
+    Friend WithEvents Panel4 As System.Windows.Forms.Panel
+    Friend WithEvents LST_STDL As System.Windows.Forms.ListBox
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents BTN_AddSTDL As Elegant.Ui.Button
+    Friend WithEvents BTN_DEL_STDL As Elegant.Ui.Button
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents PAN_delta2 As System.Windows.Forms.Panel
+    Friend WithEvents CHK_FrictApplyToAll As System.Windows.Forms.CheckBox
+    Friend WithEvents Panel7 As System.Windows.Forms.Panel
+    Friend WithEvents TXT_DeltaInterface As System.Windows.Forms.TextBox
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents CBX_FrictionMode As System.Windows.Forms.ComboBox
+    Friend WithEvents CBX_LoadAnalysis As System.Windows.Forms.ComboBox
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents CHK_LoadToALL As System.Windows.Forms.CheckBox
+    Friend WithEvents Panel5 As System.Windows.Forms.Panel
+    Friend WithEvents TAB_COORD As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage_Connect As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage_Coord As System.Windows.Forms.TabPage
+    Friend WithEvents CBX_BracingLine As System.Windows.Forms.ComboBox
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents TXT_EndX As System.Windows.Forms.TextBox
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents LAB_L23 As System.Windows.Forms.Label
+    Friend WithEvents TXT_StartX As System.Windows.Forms.TextBox
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Friend WithEvents LAB_L22 As System.Windows.Forms.Label
+    Friend WithEvents Label23 As System.Windows.Forms.Label
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents Label25 As System.Windows.Forms.Label
+    Friend WithEvents CBX_StartWaler2 As Elegant.Ui.ComboBox
+    Friend WithEvents CBX_EndWaler2 As Elegant.Ui.ComboBox
+    Friend WithEvents CBX_EndConnect2 As System.Windows.Forms.ComboBox
+    Friend WithEvents CBX_StartConnect2 As System.Windows.Forms.ComboBox
+    Friend WithEvents Label26 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox5 As System.Windows.Forms.GroupBox
+    Friend WithEvents PAN_CustomANG As System.Windows.Forms.Panel
+    Friend WithEvents TXT_CustomAng As System.Windows.Forms.TextBox
+    Friend WithEvents Label27 As System.Windows.Forms.Label
+    Friend WithEvents CHK_UseCustomAngle As System.Windows.Forms.CheckBox
+    Friend WithEvents TabPage_Connections As System.Windows.Forms.TabPage
+    Friend WithEvents Label28 As System.Windows.Forms.Label
+    Friend WithEvents CBX_ConnectTypeEnd As System.Windows.Forms.ComboBox
+    Friend WithEvents Label30 As System.Windows.Forms.Label
+    Friend WithEvents CBX_ConnectTypeStart As System.Windows.Forms.ComboBox
+    Friend WithEvents Label29 As System.Windows.Forms.Label
+    Friend WithEvents CBX_WalerSectionType As System.Windows.Forms.ComboBox
+    Friend WithEvents CBX_StartFixPointType As System.Windows.Forms.ComboBox
+    Friend WithEvents Label32 As System.Windows.Forms.Label
+    Friend WithEvents Label31 As System.Windows.Forms.Label
+    Friend WithEvents CBX_EndFixPointType As System.Windows.Forms.ComboBox
+    Friend WithEvents Label33_S As System.Windows.Forms.Label
+    Friend WithEvents CHK_EndIsLoading As System.Windows.Forms.CheckBox
+    Friend WithEvents CHK_StartIsLoading As System.Windows.Forms.CheckBox
+    Friend WithEvents TabExtensions As System.Windows.Forms.TabPage
+    Friend WithEvents Label33 As System.Windows.Forms.Label
+    Friend WithEvents CBX_ExtendStart As System.Windows.Forms.ComboBox
+    Friend WithEvents CBX_ExtendEnd As System.Windows.Forms.ComboBox
+    Friend WithEvents Label34 As System.Windows.Forms.Label
+    Friend WithEvents Label35 As System.Windows.Forms.Label
+    Friend WithEvents PAN_WalerEnd As System.Windows.Forms.Panel
+End Class
+End Namespace

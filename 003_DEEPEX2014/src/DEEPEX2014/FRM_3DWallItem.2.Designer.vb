@@ -1,0 +1,76 @@
+Namespace DEEPEX2014
+Partial Class FRM_3DWallItem
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
+    Friend WithEvents BTNok As Elegant.Ui.Button
+    Friend WithEvents BTNcancel As Elegant.Ui.Button
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents StatusLabel As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents Panel6 As System.Windows.Forms.Panel
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents SplitContainerProperties As System.Windows.Forms.SplitContainer
+    Friend WithEvents FlowLayoutPanel1 As FlowLayoutPanel
+    Friend WithEvents Panel5 As Panel
+    Friend WithEvents GroupBoxDebug As GroupBox
+    Friend WithEvents TrackBarDtm As TrackBar
+    Friend WithEvents CheckBoxGraphs As CheckBox
+    Friend WithEvents CheckBoxDtm As CheckBox
+    Friend WithEvents ButtonUpdatePositions As Button
+    Friend WithEvents ButtonLoadTest As Button
+    Friend WithEvents ButtonTest As Button
+    Friend WithEvents Label45 As Label
+    Friend WithEvents CheckBoxDebugFrames As CheckBox
+    Friend WithEvents LabelFileCheck As Label
+    Friend WithEvents ButtonSaveTest As Button
+    Friend WithEvents TabControl2 As TabControl
+    Friend WithEvents TabPage6 As TabPage
+    Friend WithEvents CheckBoxAlternateUpdate As CheckBox
+    Friend WithEvents LAB_L23 As Label
+    Friend WithEvents LAB_L7 As Label
+    Friend WithEvents TextBoxItemPrZ As TextBox
+    Friend WithEvents LAB_L20 As Label
+    Friend WithEvents Label35 As Label
+    Friend WithEvents Label11 As Label
+    Friend WithEvents LAB_L22 As Label
+    Friend WithEvents Label18 As Label
+    Friend WithEvents LAB_L19 As Label
+    Friend WithEvents LAB_L9 As Label
+    Friend WithEvents LAB_L21 As Label
+    Friend WithEvents Label10 As Label
+    Friend WithEvents LAB_L17 As Label
+    Friend WithEvents LAB_L8 As Label
+    Friend WithEvents TextBoxItemZ As TextBox
+    Friend WithEvents Label36 As Label
+    Friend WithEvents TextBoxItemY As TextBox
+    Friend WithEvents Label37 As Label
+    Friend WithEvents LAB_L6 As Label
+    Friend WithEvents Label30 As Label
+    Friend WithEvents TextBoxItemX As TextBox
+    Friend WithEvents TextBoxItemDimZ As TextBox
+    Friend WithEvents LAB_L5 As Label
+    Friend WithEvents TextBoxItemDimX As TextBox
+    Friend WithEvents Label42 As Label
+    Friend WithEvents TextBoxItemDimY As TextBox
+    Friend WithEvents LAB_L1 As Label
+    Friend WithEvents TextBoxItemDZ As TextBox
+    Friend WithEvents Label41 As Label
+    Friend WithEvents TextBoxItemDX As TextBox
+    Friend WithEvents Label40 As Label
+    Friend WithEvents TextBoxItemDY As TextBox
+    Friend WithEvents Label39 As Label
+    Friend WithEvents Label31 As Label
+    Friend WithEvents TextBoxItemPrX As TextBox
+    Friend WithEvents Label32 As Label
+    Friend WithEvents TextBoxItemPrY As TextBox
+    Friend WithEvents Label33 As Label
+    Friend WithEvents Label20 As Label
+    Friend WithEvents Label15 As Label
+    Friend WithEvents ButtonUpdateItem As System.Windows.Forms.Button
+    Friend WithEvents ComboBoxRelativeTags As System.Windows.Forms.ComboBox
+    Friend WithEvents ComboBoxRelativeTo As System.Windows.Forms.ComboBox
+    Friend WithEvents Label14 As Label
+End Class
+End Namespace

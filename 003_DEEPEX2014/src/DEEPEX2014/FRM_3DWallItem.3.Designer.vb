@@ -1,0 +1,70 @@
+Namespace DEEPEX2014
+Partial Class FRM_3DWallItem
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label12 As Label
+    Friend WithEvents TabPage7 As TabPage
+    Friend WithEvents CheckBoxAlternate As CheckBox
+    Friend WithEvents LAB_L16 As Label
+    Friend WithEvents LAB_L15 As Label
+    Friend WithEvents LAB_L14 As Label
+    Friend WithEvents LAB_L13 As Label
+    Friend WithEvents LAB_L12 As Label
+    Friend WithEvents LAB_L11 As Label
+    Friend WithEvents Label21 As Label
+    Friend WithEvents LabelSelectedItem As Label
+    Friend WithEvents Label26 As Label
+    Friend WithEvents TextBoxItemNewDimZ As TextBox
+    Friend WithEvents TextBoxItemNewDimX As TextBox
+    Friend WithEvents TextBoxItemNewDimY As TextBox
+    Friend WithEvents TextBoxNewDz As TextBox
+    Friend WithEvents TextBoxNewDx As TextBox
+    Friend WithEvents TextBoxNewDy As TextBox
+    Friend WithEvents TextBoxSelectedItem As TextBox
+    Friend WithEvents Label27 As Label
+    Friend WithEvents Label28 As Label
+    Friend WithEvents Label29 As Label
+    Friend WithEvents ButtonAddItem As Button
+    Friend WithEvents Label22 As Label
+    Friend WithEvents ComboBoxNewRelativeTo As ComboBox
+    Friend WithEvents Label25 As Label
+    Friend WithEvents Label23 As Label
+    Friend WithEvents Label24 As Label
+    Friend WithEvents GroupBox4 As GroupBox
+    Friend WithEvents GRB_Naming As GroupBox
+    Friend WithEvents ButtonRenameWallItemsInSegment As Button
+    Friend WithEvents Label48 As Label
+    Friend WithEvents TextBoxStartNumbers As TextBox
+    Friend WithEvents CHK_ContinueNumbering As CheckBox
+    Friend WithEvents ButtonRenameWallItems As Button
+    Friend WithEvents PAN_SecondaryNames As Panel
+    Friend WithEvents Label47 As Label
+    Friend WithEvents TextBoxSecondaryNames As TextBox
+    Friend WithEvents CHK_NameSecondary As CheckBox
+    Friend WithEvents Label46 As Label
+    Friend WithEvents TextBoxNamePrimary As TextBox
+    Friend WithEvents LabelItemName As Label
+    Friend WithEvents TextBoxItemName As TextBox
+    Friend WithEvents ButtonAutoCompleteAllWallSegs As Button
+    Friend WithEvents CBX_WallSectionCustom As ComboBox
+    Friend WithEvents Label17 As Label
+    Friend WithEvents Label9 As Label
+    Friend WithEvents ListBoxItems As ListBox
+    Friend WithEvents ButtonAutoComplete As Button
+    Friend WithEvents CheckBoxUseSingleSection As CheckBox
+    Friend WithEvents ButtonDeleteItem As Button
+    Friend WithEvents GroupBox6 As GroupBox
+    Friend WithEvents ComboBoxPerimeters As ComboBox
+    Friend WithEvents Label34 As Label
+    Friend WithEvents ComboBoxSegments As ComboBox
+    Friend WithEvents Label16 As Label
+    Friend WithEvents SplitContainerViewsVerical As SplitContainer
+    Friend WithEvents SplitContainer1 As SplitContainer
+    Friend WithEvents Panel7 As Panel
+    Friend WithEvents Label38 As Label
+    Friend WithEvents CheckBoxDrawSupports As CheckBox
+    Friend WithEvents LabelMinElev As Label
+    Friend WithEvents TrackBarTop As TrackBar
+    Friend WithEvents LabelMaxElev As Label
+End Class
+End Namespace

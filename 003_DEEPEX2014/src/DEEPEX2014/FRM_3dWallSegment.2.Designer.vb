@@ -1,0 +1,70 @@
+Namespace DEEPEX2014
+Partial Class FRM_3dWallSegment
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents BTNOk As Elegant.Ui.Button
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents BTNCancel As Elegant.Ui.Button
+    Friend WithEvents CBX_WI As System.Windows.Forms.ComboBox
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents CBX_DS As System.Windows.Forms.ComboBox
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents CHK_UseCustomDS As System.Windows.Forms.CheckBox
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents TXT_Name As System.Windows.Forms.TextBox
+    Friend WithEvents PIC_WALL As System.Windows.Forms.PictureBox
+    Friend WithEvents BTNWallItems As System.Windows.Forms.Button
+    Friend WithEvents TBC_GEN As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents DGVB As System.Windows.Forms.DataGridView
+    Friend WithEvents BTN_GEN_FROM_DS As Elegant.Ui.Button
+    Friend WithEvents BTN_ADD As Elegant.Ui.Button
+    Friend WithEvents COL_NO As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents COL_EDIT As System.Windows.Forms.DataGridViewButtonColumn
+    Friend WithEvents BTN_AddWaler As Elegant.Ui.Button
+    Friend WithEvents BTN_AddGroundAnchor As Elegant.Ui.Button
+    Friend WithEvents BTN_AddGroundAnchorRow As Elegant.Ui.Button
+    Friend WithEvents BTN_GenMultAnchors As Elegant.Ui.Button
+    Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
+    Friend WithEvents Label_LL As System.Windows.Forms.Label
+    Friend WithEvents CBX_Arching_Mode As System.Windows.Forms.ComboBox
+    Friend WithEvents Label_A As System.Windows.Forms.Label
+    Friend WithEvents PAN_ARCH_WHERE As System.Windows.Forms.Panel
+    Friend WithEvents CHK_ArchEnd As System.Windows.Forms.CheckBox
+    Friend WithEvents CHK_ArchStart As System.Windows.Forms.CheckBox
+    Friend WithEvents Panel4 As System.Windows.Forms.Panel
+    Friend WithEvents PAN_Arch_UserAh As System.Windows.Forms.Panel
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Arch_aLbyH As System.Windows.Forms.TextBox
+    Friend WithEvents Label_ASD As System.Windows.Forms.Label
+    Friend WithEvents PAN_ArchCenter As System.Windows.Forms.Panel
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents TXT_ArchCenter As System.Windows.Forms.TextBox
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents PAN_ArchCorner As System.Windows.Forms.Panel
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents TXT_ArchCorner As System.Windows.Forms.TextBox
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents CHK_ApplyToAllWallSegs As CheckBox
+    Friend WithEvents CHK_APPLYALL As CheckBox
+    Friend WithEvents CHK_LOADWORST As CheckBox
+    Friend WithEvents TAB_Elevations As TabPage
+    Friend WithEvents Label10 As Label
+    Friend WithEvents CBX_TopoElevations As ComboBox
+    Friend WithEvents Label9 As Label
+    Friend WithEvents PAN_WALL_SECTION As Panel
+    Friend WithEvents CBX_WallSectionIndex As ComboBox
+    Friend WithEvents Label11 As Label
+    Friend WithEvents PAN_DS As Panel
+    Friend WithEvents CHK_DoNotLinkWallSection As CheckBox
+    Friend WithEvents GRB_ELEV As GroupBox
+    Friend WithEvents LAB_L2 As Label
+    Friend WithEvents TXT_EndEL As TextBox
+    Friend WithEvents Label14 As Label
+End Class
+End Namespace

@@ -1,0 +1,74 @@
+Namespace DEEPEX2014
+Partial Class FRM_BreakwaterWizard
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents LAB_L8 As System.Windows.Forms.Label
+    Friend WithEvents TXT_RT_BaseWidth As System.Windows.Forms.TextBox
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents LAB_L7 As System.Windows.Forms.Label
+    Friend WithEvents GRB_ToeExtension As System.Windows.Forms.GroupBox
+    Friend WithEvents TXT_EXT_H As System.Windows.Forms.TextBox
+    Friend WithEvents Label23 As System.Windows.Forms.Label
+    Friend WithEvents TXT_EXT_L As System.Windows.Forms.TextBox
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents LAB_L14 As System.Windows.Forms.Label
+    Friend WithEvents LAB_L13 As System.Windows.Forms.Label
+    Friend WithEvents LAB_L12 As System.Windows.Forms.Label
+    Friend WithEvents LAB_L11 As System.Windows.Forms.Label
+    Friend WithEvents TBC As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
+    Friend WithEvents GroupBox5 As System.Windows.Forms.GroupBox
+    Friend WithEvents DGV_ARMORS As System.Windows.Forms.DataGridView
+    Friend WithEvents Panel4 As System.Windows.Forms.Panel
+    Friend WithEvents BTN_GEN_DEF As Elegant.Ui.Button
+    Friend WithEvents BTN_ADD_ARMOR As Elegant.Ui.Button
+    Friend WithEvents GroupBox6 As System.Windows.Forms.GroupBox
+    Friend WithEvents PAN_R_yDIFF As System.Windows.Forms.Panel
+    Friend WithEvents LAB_L15 As System.Windows.Forms.Label
+    Friend WithEvents TXT_ROCK_OFFSET As System.Windows.Forms.TextBox
+    Friend WithEvents Label25 As System.Windows.Forms.Label
+    Friend WithEvents CBX_TOP_EL_ARMOR As System.Windows.Forms.ComboBox
+    Friend WithEvents PAN_R_EL As System.Windows.Forms.Panel
+    Friend WithEvents LAB_L16 As System.Windows.Forms.Label
+    Friend WithEvents TXT_ROCK_EL As System.Windows.Forms.TextBox
+    Friend WithEvents Label26 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox7 As System.Windows.Forms.GroupBox
+    Friend WithEvents PAN_HR_User As System.Windows.Forms.Panel
+    Friend WithEvents LAB_L20 As System.Windows.Forms.Label
+    Friend WithEvents TXT_HarborSide_SurfaceEL As System.Windows.Forms.TextBox
+    Friend WithEvents Label27 As System.Windows.Forms.Label
+    Friend WithEvents PAN_HR_offset As System.Windows.Forms.Panel
+    Friend WithEvents LAB_L17 As System.Windows.Forms.Label
+    Friend WithEvents TXT_HarborSide_DepthBelowRoadway As System.Windows.Forms.TextBox
+    Friend WithEvents Label29 As System.Windows.Forms.Label
+    Friend WithEvents CBX_HarborSide_SurfaceMode As System.Windows.Forms.ComboBox
+    Friend WithEvents LAB_L19 As System.Windows.Forms.Label
+    Friend WithEvents TXT_FlatBermEL As System.Windows.Forms.TextBox
+    Friend WithEvents Label28 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox8 As System.Windows.Forms.GroupBox
+    Friend WithEvents PAN_SUBGRADE As System.Windows.Forms.Panel
+    Friend WithEvents LAB_L21 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Subgrade As System.Windows.Forms.TextBox
+    Friend WithEvents Label30 As System.Windows.Forms.Label
+    Friend WithEvents CBX_SubgradeMode As System.Windows.Forms.ComboBox
+    Friend WithEvents TXT_TOE_BERM_SLOPE As System.Windows.Forms.TextBox
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents CHK_UseWall As System.Windows.Forms.CheckBox
+    Friend WithEvents CHK_IsRevetment As System.Windows.Forms.CheckBox
+    Friend WithEvents TabPage4 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage5 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage6 As System.Windows.Forms.TabPage
+    Friend WithEvents PAN_FILTER As System.Windows.Forms.Panel
+    Friend WithEvents LAB_L18 As System.Windows.Forms.Label
+    Friend WithEvents TXT_FilterT As System.Windows.Forms.TextBox
+    Friend WithEvents Label32 As System.Windows.Forms.Label
+    Friend WithEvents COL_T As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents COL_Extends As System.Windows.Forms.DataGridViewComboBoxColumn
+    Friend WithEvents COL_MAT As System.Windows.Forms.DataGridViewComboBoxColumn
+    Friend WithEvents COL_EDIT As System.Windows.Forms.DataGridViewButtonColumn
+    Friend WithEvents CHK_ExtendCoreRight As CheckBox
+    Friend WithEvents CHK_ToeRight As CheckBox
+End Class
+End Namespace

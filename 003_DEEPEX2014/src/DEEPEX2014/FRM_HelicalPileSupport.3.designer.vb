@@ -1,0 +1,70 @@
+Namespace DEEPEX2014
+Partial Class FRM_HelicalPileSupport
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label28 As System.Windows.Forms.Label
+    Friend WithEvents LAB_L6 As System.Windows.Forms.Label
+    Friend WithEvents LAB_L5 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Lfix As System.Windows.Forms.TextBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Lfree As System.Windows.Forms.TextBox
+    Friend WithEvents EfgGroupBox5 As System.Windows.Forms.GroupBox
+    Private WithEvents RBTN_EditSection As Elegant.Ui.Button
+    Friend WithEvents CBX_Index As System.Windows.Forms.ComboBox
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox6 As System.Windows.Forms.GroupBox
+    Friend WithEvents HsectionType As System.Windows.Forms.ComboBox
+    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
+    Friend WithEvents GRB_Unbraced As System.Windows.Forms.GroupBox
+    Private WithEvents BTN_kUnbraced As Elegant.Ui.Button
+    Friend WithEvents TXT_kUnbraced As System.Windows.Forms.TextBox
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Private WithEvents BTN_ToolLuV As Elegant.Ui.Button
+    Friend WithEvents LAB_L10 As System.Windows.Forms.Label
+    Friend WithEvents LAB_L9 As System.Windows.Forms.Label
+    Friend WithEvents TXT_LuV As System.Windows.Forms.TextBox
+    Friend WithEvents CHK_UserUnbraced As System.Windows.Forms.CheckBox
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents TXT_LuH As System.Windows.Forms.TextBox
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Friend WithEvents Panel7 As System.Windows.Forms.Panel
+    Friend WithEvents EfgGroupBox10 As System.Windows.Forms.GroupBox
+    Friend WithEvents RB_PrestALL As System.Windows.Forms.RadioButton
+    Friend WithEvents RB_PrestThisStage As System.Windows.Forms.RadioButton
+    Friend WithEvents TXT_Pr1 As System.Windows.Forms.TextBox
+    Friend WithEvents TXT_Pr2 As System.Windows.Forms.TextBox
+    Friend WithEvents RB_PrestFromTo As System.Windows.Forms.RadioButton
+    Friend WithEvents TabPage4 As System.Windows.Forms.TabPage
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents PAN_COR As System.Windows.Forms.Panel
+    Friend WithEvents GRB_Galvanize As System.Windows.Forms.GroupBox
+    Friend WithEvents LAB_PROT1 As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Tprotect As System.Windows.Forms.TextBox
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents CBX_ProtectType As System.Windows.Forms.ComboBox
+    Private WithEvents CHK_IncludeCorrosion As Elegant.Ui.CheckBox
+    Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
+    Friend WithEvents EfgGroupBox15 As System.Windows.Forms.GroupBox
+    Friend WithEvents LAB_L12 As System.Windows.Forms.Label
+    Friend WithEvents Label23 As System.Windows.Forms.Label
+    Friend WithEvents TXT_LuResult As System.Windows.Forms.Label
+    Friend WithEvents GRB_Tloss As System.Windows.Forms.GroupBox
+    Friend WithEvents PAN_LossZinc As System.Windows.Forms.Panel
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents TXT_lossZinc As System.Windows.Forms.Label
+    Friend WithEvents LAB_PROT As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents TXT_lossSteel As System.Windows.Forms.Label
+    Friend WithEvents LAB_DX2 As System.Windows.Forms.Label
+    Friend WithEvents TXT_STR_Calc As System.Windows.Forms.Label
+    Friend WithEvents LAB_FS_STRused As System.Windows.Forms.Label
+    Friend WithEvents LAB_FS_STR As System.Windows.Forms.Label
+    Friend WithEvents Label29 As System.Windows.Forms.Label
+    Friend WithEvents LAB_F5 As System.Windows.Forms.Label
+    Friend WithEvents Label25 As System.Windows.Forms.Label
+    Friend WithEvents TXT_PallSTR As System.Windows.Forms.Label
+    Friend WithEvents TXT_PultSTR As System.Windows.Forms.Label
+End Class
+End Namespace

@@ -1,0 +1,70 @@
+Namespace DEEPEX2014
+Partial Class FRM_HelicalPileSupport
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents NHsectionType As System.Windows.Forms.ComboBox
+    Friend WithEvents DataGridView1 As System.Windows.Forms.DataGridView
+    Friend WithEvents GroupBox12 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox13 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label31 As System.Windows.Forms.Label
+    Friend WithEvents NH_TXT_Angle As System.Windows.Forms.TextBox
+    Friend WithEvents Label33 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox14 As System.Windows.Forms.GroupBox
+    Friend WithEvents LAB_L25 As System.Windows.Forms.Label
+    Friend WithEvents LAB_L24 As System.Windows.Forms.Label
+    Friend WithEvents Label37 As System.Windows.Forms.Label
+    Friend WithEvents NH_TXT_X As System.Windows.Forms.TextBox
+    Friend WithEvents Label38 As System.Windows.Forms.Label
+    Friend WithEvents NH_TXT_Z As System.Windows.Forms.TextBox
+    Friend WithEvents GroupBox16 As System.Windows.Forms.GroupBox
+    Friend WithEvents LAB_L27 As System.Windows.Forms.Label
+    Friend WithEvents LAB_L26 As System.Windows.Forms.Label
+    Friend WithEvents Label43 As System.Windows.Forms.Label
+    Friend WithEvents NH_TXT_Lfix As System.Windows.Forms.TextBox
+    Friend WithEvents Label44 As System.Windows.Forms.Label
+    Friend WithEvents NH_TXT_Lfree As System.Windows.Forms.TextBox
+    Friend WithEvents GroupBox17 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox18 As System.Windows.Forms.GroupBox
+    Friend WithEvents ScaleToFit As System.Windows.Forms.CheckBox
+    Friend WithEvents Slider2 As System.Windows.Forms.TrackBar
+    Friend WithEvents PAN_PileTypeMethod As System.Windows.Forms.Panel
+    Friend WithEvents CBX_PileTypeMethod As System.Windows.Forms.ComboBox
+    Friend WithEvents Label34 As System.Windows.Forms.Label
+    Friend WithEvents CBX_DrivenConcType As System.Windows.Forms.ComboBox
+    Friend WithEvents Label36 As System.Windows.Forms.Label
+    Friend WithEvents PAN_DrivenTypes As System.Windows.Forms.Panel
+    Friend WithEvents CHK_TipIsPlugged As System.Windows.Forms.CheckBox
+    Friend WithEvents PAN_CAISSON As System.Windows.Forms.Panel
+    Friend WithEvents CHK_UseBell As System.Windows.Forms.CheckBox
+    Friend WithEvents BTN_EditBell As System.Windows.Forms.Button
+    Friend WithEvents CHK_UnbracedMainShaft As System.Windows.Forms.CheckBox
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents DGV_L As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DGV_Section As System.Windows.Forms.DataGridViewComboBoxColumn
+    Friend WithEvents DGV_Edit As System.Windows.Forms.DataGridViewButtonColumn
+    Friend WithEvents NonPrismatic As Windows.Forms.DataGridViewCheckBoxColumn
+    Friend WithEvents GroupBox19 As Windows.Forms.GroupBox
+    Friend WithEvents TXT_PileName As Windows.Forms.TextBox
+    Friend WithEvents Label39 As Windows.Forms.Label
+    Friend WithEvents PAN_ADDITIONAL As Windows.Forms.Panel
+    Friend WithEvents CHK_IsFixed As Windows.Forms.CheckBox
+    Friend WithEvents LAB_L15 As Windows.Forms.Label
+    Friend WithEvents TXT_Spacing As Windows.Forms.TextBox
+    Friend WithEvents Label41 As Windows.Forms.Label
+    Friend WithEvents PAN_Y2 As Windows.Forms.Panel
+    Friend WithEvents LAB_L21 As Windows.Forms.Label
+    Friend WithEvents TXT_Y2 As Windows.Forms.TextBox
+    Friend WithEvents Label42 As Windows.Forms.Label
+    Friend WithEvents PAN_Y1 As Windows.Forms.Panel
+    Friend WithEvents LAB_L29 As Windows.Forms.Label
+    Friend WithEvents TXT_Y1 As Windows.Forms.TextBox
+    Friend WithEvents Label45 As Windows.Forms.Label
+    Friend WithEvents PAN_SPACING As Windows.Forms.Panel
+    Friend WithEvents Panel4 As Windows.Forms.Panel
+    Friend WithEvents PAN_ROTATION As Windows.Forms.Panel
+    Friend WithEvents PAN_OFF1 As System.Windows.Forms.Panel
+    Friend WithEvents LAB_L31 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Loff1 As System.Windows.Forms.TextBox
+    Friend WithEvents Label48 As Windows.Forms.Label
+End Class
+End Namespace

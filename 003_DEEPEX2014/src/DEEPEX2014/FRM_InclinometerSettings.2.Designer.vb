@@ -1,0 +1,76 @@
+Namespace DEEPEX2014
+Partial Class FRM_InclinometerSettings
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TXT_ZposDescribe As System.Windows.Forms.TextBox
+    Friend WithEvents TXT_YposDescribe As System.Windows.Forms.TextBox
+    Friend WithEvents TXT_XposDescribe As System.Windows.Forms.TextBox
+    Friend WithEvents TXT_Step As System.Windows.Forms.TextBox
+    Friend WithEvents TBX_Zpos As System.Windows.Forms.TextBox
+    Friend WithEvents TBX_Ypos As System.Windows.Forms.TextBox
+    Friend WithEvents TBX_InstDate As System.Windows.Forms.TextBox
+    Friend WithEvents TBX_InstDepth As System.Windows.Forms.TextBox
+    Friend WithEvents TBX_Xpos As System.Windows.Forms.TextBox
+    Friend WithEvents TBX_InstName As System.Windows.Forms.TextBox
+    Friend WithEvents TBX_InstAlpha As System.Windows.Forms.TextBox
+    Friend WithEvents LBL_InstLay1 As System.Windows.Forms.Label
+    Friend WithEvents LBL_Zpos As System.Windows.Forms.Label
+    Friend WithEvents TBX_InstId As System.Windows.Forms.TextBox
+    Friend WithEvents LBL_InstStatus As System.Windows.Forms.Label
+    Friend WithEvents LBL_Ypos As System.Windows.Forms.Label
+    Friend WithEvents LBL_InstDepth As System.Windows.Forms.Label
+    Friend WithEvents LBL_InstDate As System.Windows.Forms.Label
+    Friend WithEvents LBL_Xpos As System.Windows.Forms.Label
+    Friend WithEvents LBL_InstAlpha As System.Windows.Forms.Label
+    Friend WithEvents LBL_InstName As System.Windows.Forms.Label
+    Friend WithEvents LBL_InstType As System.Windows.Forms.Label
+    Friend WithEvents LBL_InstId As System.Windows.Forms.Label
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents BTN_Cancel As Elegant.Ui.Button
+    Friend WithEvents BTN_Ok As Elegant.Ui.Button
+    Friend WithEvents LST_FileChoosen As System.Windows.Forms.ListBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As Elegant.Ui.Label
+    Friend WithEvents BTN_Color As System.Windows.Forms.Button
+    Friend WithEvents Label4 As Elegant.Ui.Label
+    Friend WithEvents CBX_Marker As System.Windows.Forms.ComboBox
+    Friend WithEvents ColorDialog1 As System.Windows.Forms.ColorDialog
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents PAN_Probes As System.Windows.Forms.Panel
+    Friend WithEvents Label6 As Elegant.Ui.Label
+    Friend WithEvents CBX_Probes As System.Windows.Forms.ComboBox
+    Friend WithEvents CHK_UseProbeFile As System.Windows.Forms.CheckBox
+    Friend WithEvents BTN_PassProbeNow As Elegant.Ui.Button
+    Friend WithEvents formFrameSkinner As Elegant.Ui.FormFrameSkinner
+    Friend WithEvents TXT_ProbeConstant As System.Windows.Forms.TextBox
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents CHK_HasSection As System.Windows.Forms.CheckBox
+    Friend WithEvents PAN_Section As System.Windows.Forms.Panel
+    Friend WithEvents Label8 As Elegant.Ui.Label
+    Friend WithEvents CBX_Sections As System.Windows.Forms.ComboBox
+    Friend WithEvents TXT_Xrelative As System.Windows.Forms.TextBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents CBX_Brand As System.Windows.Forms.ComboBox
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents L5 As System.Windows.Forms.Label
+    Friend WithEvents L4 As System.Windows.Forms.Label
+    Friend WithEvents L3 As System.Windows.Forms.Label
+    Friend WithEvents L2 As System.Windows.Forms.Label
+    Friend WithEvents L1 As System.Windows.Forms.Label
+    Friend WithEvents CBX_InstStatus As System.Windows.Forms.ComboBox
+    Friend WithEvents CBX_InstType As System.Windows.Forms.ComboBox
+    Friend WithEvents Panel_Spiral As System.Windows.Forms.Panel
+    Friend WithEvents BTN_Spiral_Edit As Elegant.Ui.Button
+    Friend WithEvents Label10 As Elegant.Ui.Label
+    Friend WithEvents CBX_Spiral As System.Windows.Forms.ComboBox
+    Friend WithEvents CHK_UseSpiralCorrection As System.Windows.Forms.CheckBox
+    Friend WithEvents CHK_UseRotated As System.Windows.Forms.CheckBox
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents PAN_ROT As System.Windows.Forms.Panel
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents TXT_RotatedAlpha As System.Windows.Forms.TextBox
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents TabControl1 As Elegant.Ui.TabControl
+End Class
+End Namespace

@@ -1,0 +1,76 @@
+Namespace DEEPEX2014
+Partial Class FRM_InclinometerSettings
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TabPage1 As Elegant.Ui.TabPage
+    Friend WithEvents TabPage2 As Elegant.Ui.TabPage
+    Friend WithEvents PAN_Transpose As System.Windows.Forms.Panel
+    Friend WithEvents LAB_DX1 As System.Windows.Forms.Label
+    Friend WithEvents TXT_TransposeA As System.Windows.Forms.TextBox
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents CHK_TransposeBase As System.Windows.Forms.CheckBox
+    Friend WithEvents LAB_DX2 As System.Windows.Forms.Label
+    Friend WithEvents TXT_TransposeB As System.Windows.Forms.TextBox
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents TabPage3 As Elegant.Ui.TabPage
+    Friend WithEvents PAN_TransposeCorrections As System.Windows.Forms.Panel
+    Friend WithEvents BTN_TranposeEdit As Elegant.Ui.Button
+    Friend WithEvents Label13 As Elegant.Ui.Label
+    Friend WithEvents CBX_TransposeIndex As System.Windows.Forms.ComboBox
+    Friend WithEvents CHK_UseTransposeCorrection As System.Windows.Forms.CheckBox
+    Friend WithEvents CHK_SumFromTop As System.Windows.Forms.CheckBox
+    Friend WithEvents TabPage4 As Elegant.Ui.TabPage
+    Friend WithEvents TabPage5 As Elegant.Ui.TabPage
+    Friend WithEvents PAN_BASE_READ As System.Windows.Forms.Panel
+    Friend WithEvents Label17 As Elegant.Ui.Label
+    Friend WithEvents CBX_BASE_READ As System.Windows.Forms.ComboBox
+    Friend WithEvents CHK_UseCustomBaseReading As System.Windows.Forms.CheckBox
+    Friend WithEvents Tab_Graph As Elegant.Ui.TabPage
+    Friend WithEvents CHK_CustomX As System.Windows.Forms.CheckBox
+    Friend WithEvents PAN_AxisScale As System.Windows.Forms.Panel
+    Friend WithEvents LAB_DX6 As System.Windows.Forms.Label
+    Friend WithEvents LAB_DX5 As System.Windows.Forms.Label
+    Friend WithEvents TXT_MajorUnit As System.Windows.Forms.TextBox
+    Friend WithEvents TXT_MinorUnit As System.Windows.Forms.TextBox
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents LAB_DX4 As Windows.Forms.Label
+    Friend WithEvents LAB_DX3 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Xmax As System.Windows.Forms.TextBox
+    Friend WithEvents TXT_xMin As System.Windows.Forms.TextBox
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents CHK_Process As System.Windows.Forms.CheckBox
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents TabPage6 As Elegant.Ui.TabPage
+    Friend WithEvents GroupBox5 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents CBX_DepthType_Dif As System.Windows.Forms.ComboBox
+    Friend WithEvents Label20 As Elegant.Ui.Label
+    Friend WithEvents CHK_UseDifferentElevations As System.Windows.Forms.CheckBox
+    Friend WithEvents PAN_AdditionalCasing As System.Windows.Forms.Panel
+    Friend WithEvents CHK_ReportDepths As System.Windows.Forms.CheckBox
+    Friend WithEvents CBX_WaterLevels As System.Windows.Forms.ComboBox
+    Friend WithEvents CBX_ExcLevels As System.Windows.Forms.ComboBox
+    Friend WithEvents Button1 As Elegant.Ui.Button
+    Friend WithEvents CNTM_Probe As ContextMenuStrip
+    Friend WithEvents Geokon20000ToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents PAN_BRAND As Windows.Forms.Panel
+    Friend WithEvents PAN_SISGEO_SEQ As Windows.Forms.Panel
+    Friend WithEvents Label23 As Windows.Forms.Label
+    Friend WithEvents CBX_SisgeoSequence As Windows.Forms.ComboBox
+    Friend WithEvents TAB_DIR As Elegant.Ui.TabPage
+    Friend WithEvents PAN_SISGEO_DIR As Windows.Forms.Panel
+    Friend WithEvents Label25 As Elegant.Ui.Label
+    Friend WithEvents Label24 As Elegant.Ui.Label
+    Friend WithEvents CBX_DIR_B As Windows.Forms.ComboBox
+    Friend WithEvents CBX_DIR_A As Windows.Forms.ComboBox
+    Friend WithEvents CHK_UseZeroPoint As Windows.Forms.CheckBox
+    Friend WithEvents Label26 As Windows.Forms.Label
+    Friend WithEvents Sisgeo20000ToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents PAN_NOTE As Windows.Forms.Panel
+    Friend WithEvents Label27 As Windows.Forms.Label
+    Friend WithEvents TXT_QuickDescribe As Windows.Forms.TextBox
+    Friend WithEvents CHK_ShowDecribe As Windows.Forms.CheckBox
+End Class
+End Namespace

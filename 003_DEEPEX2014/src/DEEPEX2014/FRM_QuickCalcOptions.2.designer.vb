@@ -1,0 +1,69 @@
+Namespace DEEPEX2014
+    Partial Class FRM_QuickCalcOptions
+        Inherits System.Windows.Forms.Form
+
+        Friend WithEvents Label1 As Label
+        Friend WithEvents Label2 As Label
+        Friend WithEvents Label3 As Label
+        Friend WithEvents ErrorProvider1 As ErrorProvider
+        Friend WithEvents Label4 As Label
+        Friend WithEvents Label5 As Label
+        Friend WithEvents LAB_FHWAnote As Label
+        Friend WithEvents Label6 As Label
+        Friend WithEvents Label7 As Label
+        Friend WithEvents Label8 As Label
+        Friend WithEvents LAB_KpFS As Label
+        Friend WithEvents LAB_KoMult As Label
+        Friend WithEvents Label35 As Label
+        Friend WithEvents Label34 As Label
+        Friend WithEvents Label36 As Label
+        Friend WithEvents Label37 As Label
+        Friend WithEvents Label9 As Label
+        Friend WithEvents LAB_EQ_ExcessRu As Label
+        Friend WithEvents LAB_EQ_BEF2 As Label
+        Friend WithEvents Label33 As Label
+        Friend WithEvents Label32 As Label
+        Friend WithEvents Label31 As Label
+        Friend WithEvents Label29 As Label
+        Friend WithEvents Label28 As Label
+        Friend WithEvents Label27 As Label
+        Friend WithEvents Label26 As Label
+        Friend WithEvents Label48 As Label
+        Friend WithEvents Label10 As Label
+        Friend WithEvents Label44 As Label
+        Friend WithEvents Label43 As Label
+        Friend WithEvents Label42 As Label
+        Friend WithEvents Label45 As Label
+        Friend WithEvents Label46 As Label
+        Friend WithEvents Label11 As Label
+        Friend WithEvents Label12 As Label
+        Friend WithEvents Label13 As Label
+        Friend WithEvents LAB_Delta As Label
+        Friend WithEvents Label15 As Label
+        Friend WithEvents Label14 As Label
+        Friend WithEvents LAB_SoilCase As Label
+        Friend WithEvents Label16 As Label
+        Friend WithEvents Panel_Ok As Elegant.Ui.Panel
+        Friend WithEvents EfgGroup0_TrapezoidPressureOptions As GroupBox
+        Friend WithEvents TXT_HtriangBot As Elegant.Ui.TextBox
+        Friend WithEvents TXT_HtriangKa As Elegant.Ui.TextBox
+        Friend WithEvents TXT_KaTrapezoid As Elegant.Ui.TextBox
+        Friend WithEvents TXT_KaTrapezoid2 As Elegant.Ui.TextBox
+        Friend WithEvents TXT_mClays As Elegant.Ui.TextBox
+        Friend WithEvents EfgGroup1_PeckFHWA As GroupBox
+        Friend WithEvents CHK_Use50PercentLimit As Elegant.Ui.CheckBox
+        Friend WithEvents EfgGroup3_TwoStepPress As GroupBox
+        Friend WithEvents TXT_Drive_TwoStep_RM2 As Elegant.Ui.TextBox
+        Friend WithEvents TXT_Drive_TwoStep_RM1 As Elegant.Ui.TextBox
+        Friend WithEvents EfgGroup6_Settlement As GroupBox
+        Friend WithEvents TXT_SETTL_nD As Elegant.Ui.TextBox
+        Friend WithEvents TXT_SETTL_iFP As Elegant.Ui.TextBox
+        Friend WithEvents TXT_SETTL_DcminF As Elegant.Ui.TextBox
+        Friend WithEvents TXT_SETTL_DsF As Elegant.Ui.TextBox
+        Friend WithEvents CHK_SETTL_SpringClough As Elegant.Ui.CheckBox
+        Friend WithEvents EfgGroupBox2 As GroupBox
+        Friend WithEvents RB_PrestFromTo As Elegant.Ui.RadioButton
+        Friend WithEvents RB_PrestAll As Elegant.Ui.RadioButton
+        Friend WithEvents RB_PrestThisStage As Elegant.Ui.RadioButton
+    End Class
+End Namespace

@@ -1,0 +1,74 @@
+Namespace DEEPEX2014
+Partial Class FRM_RT_Wall
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
+    Friend WithEvents DGR_sliding As System.Windows.Forms.DataGridView
+    Friend WithEvents DGR_bearing As System.Windows.Forms.DataGridView
+    Friend WithEvents DataGridView1 As System.Windows.Forms.DataGridView
+    Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Friend WithEvents Label25 As System.Windows.Forms.Label
+    Friend WithEvents Label26 As System.Windows.Forms.Label
+    Friend WithEvents Label27 As System.Windows.Forms.Label
+    Friend WithEvents Label28 As System.Windows.Forms.Label
+    Friend WithEvents Label23 As System.Windows.Forms.Label
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents Label30 As System.Windows.Forms.Label
+    Friend WithEvents Label33 As System.Windows.Forms.Label
+    Friend WithEvents Label29 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents PAN_PIER As System.Windows.Forms.Panel
+    Friend WithEvents Label37 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Spass As System.Windows.Forms.TextBox
+    Friend WithEvents Label36 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Sact As System.Windows.Forms.TextBox
+    Friend WithEvents Label35 As System.Windows.Forms.Label
+    Friend WithEvents TXT_SpaceH As System.Windows.Forms.TextBox
+    Friend WithEvents Label34 As System.Windows.Forms.Label
+    Friend WithEvents TXT_WidthH As System.Windows.Forms.TextBox
+    Friend WithEvents TBC_GEN As System.Windows.Forms.TabControl
+    Friend WithEvents TABPAGE_REINF As System.Windows.Forms.TabPage
+    Friend WithEvents TABPAGE_PTS As System.Windows.Forms.TabPage
+    Friend WithEvents Label38 As System.Windows.Forms.Label
+    Friend WithEvents DGV_PTS As System.Windows.Forms.DataGridView
+    Friend WithEvents COL_X As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents COL_EL As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents CBX_GEN_TYPE As System.Windows.Forms.ComboBox
+    Friend WithEvents Tab_Piles As System.Windows.Forms.TabPage
+    Friend WithEvents Label39 As System.Windows.Forms.Label
+    Friend WithEvents DGV_PILES As System.Windows.Forms.DataGridView
+    Friend WithEvents GRB_PILE_OPTS As System.Windows.Forms.GroupBox
+    Friend WithEvents CHK_PilesAreFixed As System.Windows.Forms.CheckBox
+    Friend WithEvents BTN_ADD_PILE As Elegant.Ui.Button
+    Friend WithEvents PAN_ABUT_WIDTH As System.Windows.Forms.Panel
+    Friend WithEvents Label40 As System.Windows.Forms.Label
+    Friend WithEvents TXT_AbutmentWidth As System.Windows.Forms.TextBox
+    Friend WithEvents PBX_PLAN As System.Windows.Forms.PictureBox
+    Friend WithEvents COL_NAME As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn1 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents COL_Y As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents COL_L As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents COL_ROT As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents COL_ANGLE As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents COL_Lfree As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents COL_EDIT As System.Windows.Forms.DataGridViewButtonColumn
+    Friend WithEvents Tab_Infill As System.Windows.Forms.TabPage
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox5 As System.Windows.Forms.GroupBox
+    Friend WithEvents PBX_QUAY As System.Windows.Forms.PictureBox
+    Friend WithEvents Panel4 As System.Windows.Forms.Panel
+    Friend WithEvents BTN_ADD_INFILL_ZONE As System.Windows.Forms.Button
+    Friend WithEvents DGV_QUAY As System.Windows.Forms.DataGridView
+    Friend WithEvents COL_ZONE As System.Windows.Forms.DataGridViewButtonColumn
+    Friend WithEvents GRB_INFILL_RECT As System.Windows.Forms.GroupBox
+    Friend WithEvents BTN_GEN_INFILL_RECT_PAT As System.Windows.Forms.Button
+    Friend WithEvents Label43 As System.Windows.Forms.Label
+    Friend WithEvents Label42 As System.Windows.Forms.Label
+End Class
+End Namespace

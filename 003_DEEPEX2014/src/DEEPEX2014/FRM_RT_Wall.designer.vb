@@ -1,0 +1,76 @@
+Namespace DEEPEX2014
+Partial Class FRM_RT_Wall
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents DGR As System.Windows.Forms.DataGridView
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents CHK_Stem As System.Windows.Forms.CheckBox
+    Friend WithEvents GRB_DIMS As System.Windows.Forms.GroupBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents ErrorProvider1 As System.Windows.Forms.ErrorProvider
+    Friend WithEvents CHK_DrainBackFace As System.Windows.Forms.CheckBox
+    Friend WithEvents REB_USE As System.Windows.Forms.DataGridViewCheckBoxColumn
+    Friend WithEvents REB_P1 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents REB_P2 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents REB_TYPE As System.Windows.Forms.DataGridViewComboBoxColumn
+    Friend WithEvents REB_S As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents REB_N As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents REB_C As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents COL_Ast As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents CHK_UseToe As System.Windows.Forms.CheckBox
+    Friend WithEvents CHK_UseHeel As System.Windows.Forms.CheckBox
+    Friend WithEvents CHK_UseEdgeDrive As System.Windows.Forms.CheckBox
+    Friend WithEvents CBX_Rshrink As System.Windows.Forms.ComboBox
+    Friend WithEvents Label63 As System.Windows.Forms.Label
+    Friend WithEvents LAB_D1 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Rs_S As System.Windows.Forms.TextBox
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents HelpProvider1 As System.Windows.Forms.HelpProvider
+    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label44 As System.Windows.Forms.Label
+    Friend WithEvents Label41 As System.Windows.Forms.Label
+    Friend WithEvents CBX_RebarMat As System.Windows.Forms.ComboBox
+    Friend WithEvents CBX_ConcMat As System.Windows.Forms.ComboBox
+    Friend WithEvents Label32 As System.Windows.Forms.Label
+    Friend WithEvents TXT_gConc As System.Windows.Forms.TextBox
+    Friend WithEvents LAB_g1 As System.Windows.Forms.Label
+    Friend WithEvents Label31 As System.Windows.Forms.Label
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents CBX_fyRebar As System.Windows.Forms.ComboBox
+    Friend WithEvents TXT_FcTP As System.Windows.Forms.TextBox
+    Friend WithEvents CBX_Fc As System.Windows.Forms.ComboBox
+    Friend WithEvents LAB_E1 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Econc As System.Windows.Forms.TextBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents LAB_Fc1 As System.Windows.Forms.Label
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents LAB_Fc2 As System.Windows.Forms.Label
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents GRB_NAME As System.Windows.Forms.GroupBox
+    Friend WithEvents TXT_Name As System.Windows.Forms.TextBox
+    Private WithEvents FormFrameSkinner1 As Elegant.Ui.FormFrameSkinner
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents ListViewType As System.Windows.Forms.ListView
+    Friend WithEvents COL_WallType As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ImageList1 As System.Windows.Forms.ImageList
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents PAN_HeelWidth As System.Windows.Forms.Panel
+    Friend WithEvents PAN_Stem As System.Windows.Forms.Panel
+    Friend WithEvents PAN_ToeWidth As System.Windows.Forms.Panel
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+    Friend WithEvents PAN_ShearKey As Panel
+End Class
+End Namespace

@@ -1,0 +1,71 @@
+Namespace DEEPEX2014
+Partial Class FRM_SeismicNew
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents GroupBox1 As GroupBox
+    Friend WithEvents GRB3 As GroupBox
+    Friend WithEvents GRB2 As GroupBox
+    Friend WithEvents GRB3B As GroupBox
+    Friend WithEvents GRB_4 As GroupBox
+    Friend WithEvents GroupBox7 As GroupBox
+    Friend WithEvents RB_WOOD_EXTERNAL As Elegant.Ui.RadioButton
+    Friend WithEvents RB_Wall_Rigid As Elegant.Ui.RadioButton
+    Friend WithEvents RB_Wall_Flexible As Elegant.Ui.RadioButton
+    Friend WithEvents RB_R_User As Elegant.Ui.RadioButton
+    Friend WithEvents GroupBox8 As GroupBox
+    Friend WithEvents LST_EQ_Code As Elegant.Ui.ComboBox
+    Friend WithEvents Label1 As Elegant.Ui.Label
+    Friend WithEvents CHK_EQ_UseCodeAx As Elegant.Ui.CheckBox
+    Friend WithEvents LST_EQ_SoilClass As Elegant.Ui.ComboBox
+    Friend WithEvents Label2 As Elegant.Ui.Label
+    Friend WithEvents RB_R_BuildingCode As Elegant.Ui.RadioButton
+    Friend WithEvents RB_R_LiaoWhitman As Elegant.Ui.RadioButton
+    Friend WithEvents RB_R_RichardsElms As Elegant.Ui.RadioButton
+    Friend WithEvents GRB2B As GroupBox
+    Friend WithEvents TXT_EQ_I As Elegant.Ui.TextBox
+    Friend WithEvents Label4 As Elegant.Ui.Label
+    Friend WithEvents TXT_AxBase As Elegant.Ui.TextBox
+    Friend WithEvents Label3 As Elegant.Ui.Label
+    Friend WithEvents TXT_EQ_St As Elegant.Ui.TextBox
+    Friend WithEvents Label5 As Elegant.Ui.Label
+    Friend WithEvents TXT_EQ_S As Elegant.Ui.TextBox
+    Friend WithEvents Label6 As Elegant.Ui.Label
+    Friend WithEvents EFG_Water As GroupBox
+    Friend WithEvents GRB3C As GroupBox
+    Friend WithEvents GRB_3C1 As GroupBox
+    Friend WithEvents TXT_EQ_R As Elegant.Ui.TextBox
+    Friend WithEvents Label7 As Elegant.Ui.Label
+    Friend WithEvents GRB_3C2 As GroupBox
+    Friend WithEvents TXT_EQ_Dx As Elegant.Ui.TextBox
+    Friend WithEvents Label8 As Elegant.Ui.Label
+    Friend WithEvents Label9 As Elegant.Ui.Label
+    Friend WithEvents TXT_VmaxByAmax As Elegant.Ui.TextBox
+    Friend WithEvents TXT_aMax As Elegant.Ui.TextBox
+    Friend WithEvents Label10 As Elegant.Ui.Label
+    Friend WithEvents TXT_Vmax As Elegant.Ui.TextBox
+    Friend WithEvents Label11 As Elegant.Ui.Label
+    Friend WithEvents BTN_CalcRdisplacement As Elegant.Ui.Button
+    Friend WithEvents LAB_Vmax As Elegant.Ui.Label
+    Friend WithEvents LAB_Amax As Elegant.Ui.Label
+    Friend WithEvents ContextMenuExtenderProvider1 As Elegant.Ui.ContextMenuExtenderProvider
+    Friend WithEvents DropDown_Ruser As Elegant.Ui.DropDown
+    Friend WithEvents PopupMenu1 As Elegant.Ui.PopupMenu
+    Friend WithEvents GRB_3C3 As GroupBox
+    Friend WithEvents Label12 As Elegant.Ui.Label
+    Friend WithEvents CHK_ItaManual As Elegant.Ui.CheckBox
+    Friend WithEvents Label13 As Elegant.Ui.Label
+    Friend WithEvents Label14 As Elegant.Ui.Label
+    Friend WithEvents TXT_ITA_bFactor As Elegant.Ui.TextBox
+    Friend WithEvents b As Elegant.Ui.Label
+    Friend WithEvents TXT_ITA_aFactor As Elegant.Ui.TextBox
+    Friend WithEvents Label16 As Elegant.Ui.Label
+    Friend WithEvents TXT_Hwall As Elegant.Ui.TextBox
+    Friend WithEvents Label17 As Elegant.Ui.Label
+    Friend WithEvents TXT_ITA_Us As Elegant.Ui.TextBox
+    Friend WithEvents Label18 As Elegant.Ui.Label
+    Friend WithEvents BTN_R_DM08_Calculate As Elegant.Ui.Button
+    Friend WithEvents PANEL_FLEXIBLE As Elegant.Ui.Panel
+    Friend WithEvents PANEL_RIGIG As Elegant.Ui.Panel
+    Friend WithEvents RB_EQ_Impervious As Elegant.Ui.RadioButton
+End Class
+End Namespace

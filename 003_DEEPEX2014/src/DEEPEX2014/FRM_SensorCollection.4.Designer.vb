@@ -1,0 +1,79 @@
+Namespace DEEPEX2014
+Partial Class FRM_SensorCollection
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents PAN_ACCESS_PASS As System.Windows.Forms.Panel
+    Friend WithEvents CHK_Login As System.Windows.Forms.CheckBox
+    Friend WithEvents Panel5 As System.Windows.Forms.Panel
+    Friend WithEvents Panel4 As System.Windows.Forms.Panel
+    Friend WithEvents TXT_URL As System.Windows.Forms.TextBox
+    Friend WithEvents Label34 As System.Windows.Forms.Label
+    Friend WithEvents PAN_AUTHENTICATE As System.Windows.Forms.Panel
+    Friend WithEvents Label37 As System.Windows.Forms.Label
+    Friend WithEvents TXT_USER As System.Windows.Forms.TextBox
+    Friend WithEvents Label38 As System.Windows.Forms.Label
+    Friend WithEvents TXT_PASS As System.Windows.Forms.TextBox
+    Friend WithEvents PAN_DEPTH As System.Windows.Forms.Panel
+    Friend WithEvents L7 As System.Windows.Forms.Label
+    Friend WithEvents Label40 As System.Windows.Forms.Label
+    Friend WithEvents TXT_DEPTH As System.Windows.Forms.TextBox
+    Friend WithEvents CHK_HasDepth As System.Windows.Forms.CheckBox
+    Friend WithEvents TXT_ParentChannelName As System.Windows.Forms.TextBox
+    Friend WithEvents CHK_HasParent As System.Windows.Forms.CheckBox
+    Friend WithEvents CHK_EDITNODEID As System.Windows.Forms.CheckBox
+    Friend WithEvents PAN_NODEID As System.Windows.Forms.Panel
+    Friend WithEvents Label39 As System.Windows.Forms.Label
+    Friend WithEvents CBX_YIELDPOINT_TYPE As System.Windows.Forms.ComboBox
+    Friend WithEvents PAN_YIELDPOINT_TYP As System.Windows.Forms.Panel
+    Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
+    Friend WithEvents Label44 As System.Windows.Forms.Label
+    Friend WithEvents Label43 As System.Windows.Forms.Label
+    Friend WithEvents Label42 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Dip As System.Windows.Forms.TextBox
+    Friend WithEvents Label41 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Azimuth As System.Windows.Forms.TextBox
+    Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
+    Friend WithEvents Panel6 As System.Windows.Forms.Panel
+    Friend WithEvents Label46 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Elastic_Limit_Fce As System.Windows.Forms.TextBox
+    Friend WithEvents Label45 As System.Windows.Forms.Label
+    Friend WithEvents Panel8 As System.Windows.Forms.Panel
+    Friend WithEvents Label49 As System.Windows.Forms.Label
+    Friend WithEvents Label50 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Plastic_Limit_PCT As System.Windows.Forms.TextBox
+    Friend WithEvents Panel9 As System.Windows.Forms.Panel
+    Friend WithEvents LAB_F2 As System.Windows.Forms.Label
+    Friend WithEvents Label52 As System.Windows.Forms.Label
+    Friend WithEvents TXT_plastic_Limit_Fce As System.Windows.Forms.TextBox
+    Friend WithEvents Panel7 As System.Windows.Forms.Panel
+    Friend WithEvents Label47 As System.Windows.Forms.Label
+    Friend WithEvents Label48 As System.Windows.Forms.Label
+    Friend WithEvents TXT_elastic_limit_pct As System.Windows.Forms.TextBox
+    Friend WithEvents LAB_F1 As System.Windows.Forms.Label
+    Friend WithEvents Panel11 As System.Windows.Forms.Panel
+    Friend WithEvents Label51 As System.Windows.Forms.Label
+    Friend WithEvents Label54 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Ultimate_limit_pct As System.Windows.Forms.TextBox
+    Friend WithEvents Panel10 As System.Windows.Forms.Panel
+    Friend WithEvents LAB_F3 As System.Windows.Forms.Label
+    Friend WithEvents Label53 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Ultimate_limit_Fce As System.Windows.Forms.TextBox
+    Friend WithEvents TabPage4 As System.Windows.Forms.TabPage
+    Friend WithEvents DGV_ALERTS As System.Windows.Forms.DataGridView
+    Friend WithEvents COL_ALERTS As System.Windows.Forms.DataGridViewComboBoxColumn
+    Friend WithEvents Label55 As System.Windows.Forms.Label
+    Friend WithEvents TabControl2 As System.Windows.Forms.TabControl
+    Friend WithEvents TAB_SENSOR As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage6 As System.Windows.Forms.TabPage
+    Friend WithEvents Label56 As System.Windows.Forms.Label
+    Friend WithEvents TabPage5 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage7 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage8 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage9 As System.Windows.Forms.TabPage
+    Friend WithEvents DGV_Channel_Alerts As System.Windows.Forms.DataGridView
+    Friend WithEvents Label57 As System.Windows.Forms.Label
+
+End Class
+End Namespace

@@ -1,0 +1,69 @@
+Namespace DEEPEX2014
+Partial Class FRM_Slabs
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Friend WithEvents LST_Slabs As System.Windows.Forms.ListBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents TXT_E As System.Windows.Forms.TextBox
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents ErrorProvider1 As System.Windows.Forms.ErrorProvider
+    Friend WithEvents ErrorProvider2 As System.Windows.Forms.ErrorProvider
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents BTN_Recalculate As System.Windows.Forms.Button
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents Label27 As System.Windows.Forms.Label
+    Friend WithEvents Label28 As System.Windows.Forms.Label
+    Friend WithEvents Label29 As System.Windows.Forms.Label
+    Friend WithEvents Label32 As System.Windows.Forms.Label
+    Friend WithEvents Label33 As System.Windows.Forms.Label
+    Friend WithEvents CBX_Fc As System.Windows.Forms.ComboBox
+    Friend WithEvents TXT_AsBot As System.Windows.Forms.TextBox
+    Friend WithEvents TXT_AsTop As System.Windows.Forms.TextBox
+    Friend WithEvents TXT_NRbot As System.Windows.Forms.TextBox
+    Friend WithEvents CBX_Rbot As System.Windows.Forms.ComboBox
+    Friend WithEvents TXT_NRtop As System.Windows.Forms.TextBox
+    Friend WithEvents CBX_Rtop As System.Windows.Forms.ComboBox
+    Friend WithEvents TXT_Bw As System.Windows.Forms.TextBox
+    Friend WithEvents CBX_fy As System.Windows.Forms.ComboBox
+    Friend WithEvents RB_IsTslab As System.Windows.Forms.RadioButton
+    Friend WithEvents RB_IsRect As System.Windows.Forms.RadioButton
+    Friend WithEvents TXT_Cbot As System.Windows.Forms.TextBox
+    Friend WithEvents TXT_Ctop As System.Windows.Forms.TextBox
+    Friend WithEvents Label36 As System.Windows.Forms.Label
+    Friend WithEvents Label37 As System.Windows.Forms.Label
+    Friend WithEvents Label39 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Mmax As System.Windows.Forms.TextBox
+    Friend WithEvents LAB_E As System.Windows.Forms.Label
+    Friend WithEvents LAB_Fc1 As System.Windows.Forms.Label
+    Friend WithEvents LAB_Fc2 As System.Windows.Forms.Label
+    Friend WithEvents LAB_A3 As System.Windows.Forms.Label
+    Friend WithEvents LAB_A2 As System.Windows.Forms.Label
+    Friend WithEvents LAB_L4 As System.Windows.Forms.Label
+    Friend WithEvents LAB_L3 As System.Windows.Forms.Label
+    Friend WithEvents LAB_L2 As System.Windows.Forms.Label
+    Friend WithEvents LAB_I1 As System.Windows.Forms.Label
+    Friend WithEvents LAB_A1 As System.Windows.Forms.Label
+    Friend WithEvents LAB_L1 As System.Windows.Forms.Label
+    Friend WithEvents LAB_L6 As System.Windows.Forms.Label
+    Friend WithEvents LAB_L5 As System.Windows.Forms.Label
+    Friend WithEvents LAB_M1 As System.Windows.Forms.Label
+    Friend WithEvents LAB_F2 As System.Windows.Forms.Label
+    Friend WithEvents LAB_F1 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox5 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox6 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents Label23 As System.Windows.Forms.Label
+End Class
+End Namespace

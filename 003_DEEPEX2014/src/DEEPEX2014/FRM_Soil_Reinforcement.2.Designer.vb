@@ -1,0 +1,73 @@
+Namespace DEEPEX2014
+Partial Class FRM_Soil_Reinforcement
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TXT_StressSTR As Label
+    Friend WithEvents Label19 As Label
+    Friend WithEvents TXT_StressCheck As Label
+    Friend WithEvents FormFrameSkinner1 As Elegant.Ui.FormFrameSkinner
+    Friend WithEvents Panel1 As Panel
+    Friend WithEvents BTNOk As Elegant.Ui.Button
+    Friend WithEvents Panel6 As Elegant.Ui.Panel
+    Friend WithEvents BTNCancel As Elegant.Ui.Button
+    Friend WithEvents TabControl1 As TabControl
+    Friend WithEvents TabPage1 As TabPage
+    Friend WithEvents EfgGroupBox8 As GroupBox
+    Friend WithEvents CHK_Active As Elegant.Ui.CheckBox
+    Friend WithEvents CHK_Permanent As Elegant.Ui.CheckBox
+    Friend WithEvents EfgGroupBox5 As GroupBox
+    Friend WithEvents GroupBox3 As GroupBox
+    Friend WithEvents Label6 As Label
+    Friend WithEvents Label10 As Label
+    Friend WithEvents TXT_capLoss As TextBox
+    Friend WithEvents CHK_UseCapLoss As Elegant.Ui.CheckBox
+    Friend WithEvents RBTN_EditSection As Elegant.Ui.Button
+    Friend WithEvents CBX_Index As ComboBox
+    Friend WithEvents Label11 As Label
+    Friend WithEvents EfgGroupBox10 As GroupBox
+    Friend WithEvents RB_PrestALL As RadioButton
+    Friend WithEvents RB_PrestThisStage As RadioButton
+    Friend WithEvents TXT_Pr1 As TextBox
+    Friend WithEvents TXT_Pr2 As TextBox
+    Friend WithEvents RB_PrestFromTo As RadioButton
+    Friend WithEvents EfgGroupBox1 As GroupBox
+    Friend WithEvents GRB_5 As GroupBox
+    Friend WithEvents Label17 As Label
+    Friend WithEvents TXT_Angle As TextBox
+    Friend WithEvents Label4 As Label
+    Friend WithEvents GRB_3 As GroupBox
+    Friend WithEvents LAB_L3 As Label
+    Friend WithEvents LAB_L2 As Label
+    Friend WithEvents Label2 As Label
+    Friend WithEvents TXT_X As TextBox
+    Friend WithEvents Label1 As Label
+    Friend WithEvents TXT_Z As TextBox
+    Friend WithEvents GRB_4 As GroupBox
+    Friend WithEvents LAB_L8 As Label
+    Friend WithEvents LAB_L6 As Label
+    Friend WithEvents LAB_L5 As Label
+    Friend WithEvents Label3 As Label
+    Friend WithEvents TXT_Lfix As TextBox
+    Friend WithEvents Label5 As Label
+    Friend WithEvents TXT_S As TextBox
+    Friend WithEvents TXT_Lfree As TextBox
+    Friend WithEvents Label7 As Label
+    Friend WithEvents GroupBox1 As GroupBox
+    Friend WithEvents TXT_Name As TextBox
+    Friend WithEvents TabPage3 As TabPage
+    Friend WithEvents EfgGroupBox15 As GroupBox
+    Friend WithEvents LAB_FS_STRused As Label
+    Friend WithEvents LAB_FS_STR As Label
+    Friend WithEvents Label29 As Label
+    Friend WithEvents LAB_F5 As Label
+    Friend WithEvents Label25 As Label
+    Friend WithEvents TXT_PallSTR As Label
+    Friend WithEvents TXT_PultSTR As Label
+    Friend WithEvents LAB_F7 As Label
+    Friend WithEvents EfgGroupBox14 As GroupBox
+    Friend WithEvents LAB_FSgeoUSED As Label
+    Friend WithEvents LAB_FSgeo As Label
+    Friend WithEvents TXT_PallGEO As Label
+    Friend WithEvents Label18 As Label
+End Class
+End Namespace

@@ -1,0 +1,73 @@
+Namespace DEEPEX2014
+Partial Class FRM_SteelConnectionInstance
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Name As System.Windows.Forms.TextBox
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Private WithEvents BTNOk As Elegant.Ui.Button
+    Friend WithEvents Panel8 As System.Windows.Forms.Panel
+    Private WithEvents BTNCancel As Elegant.Ui.Button
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents GRB_WELDS_H_FLAT As System.Windows.Forms.GroupBox
+    Friend WithEvents FlangeBL As System.Windows.Forms.Label
+    Friend WithEvents FLangeOutL As System.Windows.Forms.Label
+    Friend WithEvents FlangeTL As System.Windows.Forms.Label
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents FlangeInLT As System.Windows.Forms.Label
+    Friend WithEvents WebT As System.Windows.Forms.Label
+    Friend WithEvents FlangeInLB As System.Windows.Forms.Label
+    Friend WithEvents WebB As System.Windows.Forms.Label
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents FlangeInRT As System.Windows.Forms.Label
+    Friend WithEvents FlangeTR As System.Windows.Forms.Label
+    Friend WithEvents FlangeBR As System.Windows.Forms.Label
+    Friend WithEvents FlangeInRB As System.Windows.Forms.Label
+    Friend WithEvents Panel4 As System.Windows.Forms.Panel
+    Friend WithEvents FlangeOutR As System.Windows.Forms.Label
+    Public WithEvents CBX_StrutWeld As System.Windows.Forms.ComboBox
+    Friend WithEvents Label84 As System.Windows.Forms.Label
+    Friend WithEvents GRB_WELDS_HS As System.Windows.Forms.GroupBox
+    Friend WithEvents HS_FlangeBot As System.Windows.Forms.Label
+    Friend WithEvents Panel9 As System.Windows.Forms.Panel
+    Friend WithEvents HS_WebLeft As System.Windows.Forms.Label
+    Friend WithEvents Panel5 As System.Windows.Forms.Panel
+    Friend WithEvents HS_FlangeTop As System.Windows.Forms.Label
+    Friend WithEvents Panel6 As System.Windows.Forms.Panel
+    Friend WithEvents Panel7 As System.Windows.Forms.Panel
+    Friend WithEvents HS_WebR As System.Windows.Forms.Label
+    Friend WithEvents GRB_WELDS_CIRC As System.Windows.Forms.GroupBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Panel10 As System.Windows.Forms.Panel
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Panel11 As System.Windows.Forms.Panel
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Panel12 As System.Windows.Forms.Panel
+    Friend WithEvents Panel13 As System.Windows.Forms.Panel
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Panel14 As System.Windows.Forms.Panel
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents TXT_AngHOR As System.Windows.Forms.TextBox
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents DGV As System.Windows.Forms.DataGridView
+    Friend WithEvents LAB_D1 As System.Windows.Forms.Label
+    Friend WithEvents LAB_D2 As System.Windows.Forms.Label
+    Public WithEvents CBX_StiffenerWeld As System.Windows.Forms.ComboBox
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
+    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents DGV_STIFF As System.Windows.Forms.DataGridView
+    Friend WithEvents COL_EQ As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents COL_STIFF_RES As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents COL_STIFF_FORCE As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents COL_STIFF_F_COMP As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents COL_STIFF_REQUIRED As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents GroupBox5 As System.Windows.Forms.GroupBox
+    Friend WithEvents DGV_WELDS As System.Windows.Forms.DataGridView
+    Friend WithEvents GRB_STUB As System.Windows.Forms.GroupBox
+End Class
+End Namespace

@@ -1,0 +1,71 @@
+Namespace DEEPEX2014
+Partial Class FRM_SummaryPage
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
+    Friend WithEvents TAB_WallVsStage As System.Windows.Forms.TabPage
+    Friend WithEvents TAB_SupportRvsStage As System.Windows.Forms.TabPage
+    Friend WithEvents TAB_SupportRvsStageDS As System.Windows.Forms.TabPage
+    Friend WithEvents TAB_ToeFSvsStageDS As System.Windows.Forms.TabPage
+    Friend WithEvents TAB_SupportCheckVsStage As System.Windows.Forms.TabPage
+    Friend WithEvents TAB_ToeFS_RESByDRIVE As System.Windows.Forms.TabPage
+    Friend WithEvents TAB_WallV As System.Windows.Forms.TabPage
+    Friend WithEvents TAB_SummaryVsDS As System.Windows.Forms.TabPage
+    Friend WithEvents TAB_SummaryVsDSextended As System.Windows.Forms.TabPage
+    Friend WithEvents DGV_ExtendedSummary As System.Windows.Forms.DataGridView
+    Friend WithEvents TOG_SummaryExtendedDS As Elegant.Ui.ToggleButton
+    Friend WithEvents ToggleButton3 As Elegant.Ui.ToggleButton
+    Friend WithEvents ToggleButton4 As Elegant.Ui.ToggleButton
+    Friend WithEvents COL_ToeMin As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents COL_ToeFSpas As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents COL_FSrot As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents COL_FSLENGTH As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents COL_FSpasMob As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents COL_FS5 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents TAB_ExtendedOneDS As System.Windows.Forms.TabPage
+    Friend WithEvents DGV_ExtendedOneDS As System.Windows.Forms.DataGridView
+    Friend WithEvents TOG_ExtendedOneDS As Elegant.Ui.ToggleButton
+    Friend WithEvents TAB_KaKpForDS As System.Windows.Forms.TabPage
+    Friend WithEvents TOG_KaKpDS As Elegant.Ui.ToggleButton
+    Friend WithEvents TOG_ShowWarnings As Elegant.Ui.ToggleButton
+    Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents DGV_KpDown As System.Windows.Forms.DataGridView
+    Friend WithEvents DGV_KaUP As System.Windows.Forms.DataGridView
+    Friend WithEvents DataGridViewTextBoxColumn41 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn42 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn44 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn45 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn46 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn47 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn48 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn49 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn50 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents CK_Notes2 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn12 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn13 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn14 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn15 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents COL_FS5B As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents COL_EQsoil As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents COL_EQwat As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents CK_Layer As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents CK_Drain As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents CK_Method As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents CK_WDFR As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents CK_FR As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents CK_c As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents CK_SU As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents CK_KaH As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents CK_KpH As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents CK_Notes As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents TAB_SupportsEach As System.Windows.Forms.TabPage
+    Friend WithEvents DGV_SupportsEach As System.Windows.Forms.DataGridView
+    Friend WithEvents TOG_SupportRvsStageEach As Elegant.Ui.ToggleButton
+    Friend WithEvents TOG_Reinforcement As Elegant.Ui.ToggleButton
+    Friend WithEvents TAB_Reinforcement As System.Windows.Forms.TabPage
+    Friend WithEvents DGV_Reinforcement As System.Windows.Forms.DataGridView
+    Friend WithEvents COL_WR1 As System.Windows.Forms.DataGridViewTextBoxColumn
+End Class
+End Namespace

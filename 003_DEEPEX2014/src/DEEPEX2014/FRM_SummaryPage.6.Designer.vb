@@ -1,0 +1,70 @@
+Namespace DEEPEX2014
+Partial Class FRM_SummaryPage
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents DGR_SlopeOne As System.Windows.Forms.DataGridView
+    Friend WithEvents Separator1 As Elegant.Ui.Separator
+    Friend WithEvents TOG_WaleBeamsOneDS As Elegant.Ui.ToggleButton
+    Friend WithEvents TAB_WaleBeamsOneDS As System.Windows.Forms.TabPage
+    Friend WithEvents DGV_WalesOneDS As System.Windows.Forms.DataGridView
+    Friend WithEvents TAB_SoilNailsOneDS As System.Windows.Forms.TabPage
+    Friend WithEvents DGR_SoilNailsOneDS As System.Windows.Forms.DataGridView
+    Friend WithEvents TOG_SoilNailsOneDS As Elegant.Ui.ToggleButton
+    Friend WithEvents COL_Lag_Name As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents COL_Lag_T As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents COL_Lag_Sxx As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents COL_Lag_Angle As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents COL_Lag_Mat As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents COL_Lag_Span As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents COL_Lag_P As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents COL_LAG_Axial As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents COL_Lag_M As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents COL_Lag_V As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents COL_Lag_Mcap As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents COL_Lag_Vcap As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents COL_Lag_FS_M As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents COL_Lag_FS_V As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents COL_SigmaRi As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents COL_SigmaRout As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents TAB_COSTS As System.Windows.Forms.TabPage
+    Friend WithEvents Tab_CostsAll As Elegant.Ui.TabControl
+    Friend WithEvents Tab_Cost_Summary As Elegant.Ui.TabPage
+    Friend WithEvents Tab_Cost_Walls As Elegant.Ui.TabPage
+    Friend WithEvents Tab_Cost_Supports As Elegant.Ui.TabPage
+    Friend WithEvents Tab_Cost_Walers As Elegant.Ui.TabPage
+    Friend WithEvents Tab_Cost_Excavation As Elegant.Ui.TabPage
+    Friend WithEvents Tab_Cost_Dewatering As Elegant.Ui.TabPage
+    Friend WithEvents TOG_CostSummaryOneDS As Elegant.Ui.ToggleButton
+    Friend WithEvents DGV_Costs_All As System.Windows.Forms.DataGridView
+    Friend WithEvents DGV_Costs_Wall As System.Windows.Forms.DataGridView
+    Friend WithEvents DGV_Costs_Dewatering As System.Windows.Forms.DataGridView
+    Friend WithEvents DGV_Costs_Support As System.Windows.Forms.DataGridView
+    Friend WithEvents DGV_Costs_Walers As System.Windows.Forms.DataGridView
+    Friend WithEvents DGV_Costs_Excavation As System.Windows.Forms.DataGridView
+    Friend WithEvents TOG_HeelBlock As Elegant.Ui.ToggleButton
+    Friend WithEvents TAB_HeelBlocks As System.Windows.Forms.TabPage
+    Friend WithEvents DGV_HeelBlocks As System.Windows.Forms.DataGridView
+    Friend WithEvents BTN_GenReports As Elegant.Ui.Button
+    Friend WithEvents Panel5 As System.Windows.Forms.Panel
+    Friend WithEvents BTN_FrameRES As Elegant.Ui.Button
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents TXT_MAXMIN_RLAGGING As System.Windows.Forms.TextBox
+    Friend WithEvents TAB_Buildings As System.Windows.Forms.TabPage
+    Friend WithEvents DGV_Buildings As System.Windows.Forms.DataGridView
+    Friend WithEvents TOG_BuildingSummary As Elegant.Ui.ToggleButton
+    Friend WithEvents TAB_TUNNELS_DS As System.Windows.Forms.TabPage
+    Friend WithEvents DGV_TUNNEL_ALL_DS As System.Windows.Forms.DataGridView
+    Friend WithEvents TOG_TUNNEL_ALL_DS As Elegant.Ui.ToggleButton
+    Friend WithEvents TOG_TUNNELS_DS As Elegant.Ui.ToggleButton
+    Friend WithEvents TAB_TUNNEL_SINGLE_DS As System.Windows.Forms.TabPage
+    Friend WithEvents DGV_TUNNEL_DS As System.Windows.Forms.DataGridView
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label5T As Elegant.Ui.Label
+    Friend WithEvents CBX_TUNNEL2D As System.Windows.Forms.ComboBox
+    Friend WithEvents PAN_502 As System.Windows.Forms.Panel
+    Friend WithEvents LinkLabel1_502 As System.Windows.Forms.LinkLabel
+    Friend WithEvents DataGridViewTextBoxColumn21 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn17 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents COL_DZ As System.Windows.Forms.DataGridViewTextBoxColumn
+End Class
+End Namespace

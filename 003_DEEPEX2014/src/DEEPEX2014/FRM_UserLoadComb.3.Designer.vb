@@ -1,0 +1,72 @@
+Namespace DEEPEX2014
+Partial Class FRM_UserLoadComb
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TabPage7 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage8 As System.Windows.Forms.TabPage
+    Friend WithEvents PAN_UseFS_STR_SoinNailFacing As System.Windows.Forms.Panel
+    Friend WithEvents CHK_UseFS_STR_SoinNailFacing As System.Windows.Forms.CheckBox
+    Friend WithEvents CHK_UseOnlyInSlope As System.Windows.Forms.CheckBox
+    Friend WithEvents Label27 As System.Windows.Forms.Label
+    Friend WithEvents TXT_FS_Slope As System.Windows.Forms.TextBox
+    Friend WithEvents Label29 As System.Windows.Forms.Label
+    Friend WithEvents TXT_FS_STR_SoilNailFacingPermanent As System.Windows.Forms.TextBox
+    Friend WithEvents Label28 As System.Windows.Forms.Label
+    Friend WithEvents TXT_FS_STR_SoilNailFacing As System.Windows.Forms.TextBox
+    Friend WithEvents CHK_IgnoreNormalTiebackAtWall As System.Windows.Forms.CheckBox
+    Friend WithEvents CHK_UseSlopeFactorForTiebackShear As System.Windows.Forms.CheckBox
+    Friend WithEvents PAN_SlopeFactorForTiebackShear As System.Windows.Forms.Panel
+    Friend WithEvents Label30 As System.Windows.Forms.Label
+    Friend WithEvents TXT_SlopeFactorForTiebackShear As System.Windows.Forms.TextBox
+    Friend WithEvents CHK_HasFSslopeRequirements As System.Windows.Forms.CheckBox
+    Friend WithEvents PAN_FSslopeRequirements As System.Windows.Forms.Panel
+    Friend WithEvents Label35 As System.Windows.Forms.Label
+    Friend WithEvents TXT_FS_SlopeMinRequired_4ExtremeEQK As System.Windows.Forms.TextBox
+    Friend WithEvents Label34 As System.Windows.Forms.Label
+    Friend WithEvents TXT_FS_SlopeMinRequired_3Permanent As System.Windows.Forms.TextBox
+    Friend WithEvents Label33 As System.Windows.Forms.Label
+    Friend WithEvents TXT_FS_SlopeMinRequired_2Temporary As System.Windows.Forms.TextBox
+    Friend WithEvents Label32 As System.Windows.Forms.Label
+    Friend WithEvents TXT_FS_SlopeMinRequired_1Excavate As System.Windows.Forms.TextBox
+    Friend WithEvents Label31 As System.Windows.Forms.Label
+    Friend WithEvents TXT_FS_SlopeMinRequired_0General As System.Windows.Forms.TextBox
+    Friend WithEvents Label36 As System.Windows.Forms.Label
+    Friend WithEvents TXT_FS_SlopeMinRequired_5ExtremeWater As System.Windows.Forms.TextBox
+    Friend WithEvents CHK_HasFSrecommendations As System.Windows.Forms.CheckBox
+    Friend WithEvents Label37 As System.Windows.Forms.Label
+    Friend WithEvents Label38 As System.Windows.Forms.Label
+    Friend WithEvents TXT_F_DriveEarth As System.Windows.Forms.TextBox
+    Friend WithEvents PAN_FS_REQUIRE As System.Windows.Forms.Panel
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents CHK_FS_Toe As System.Windows.Forms.CheckBox
+    Friend WithEvents PAN_FS_TOE As System.Windows.Forms.Panel
+    Friend WithEvents Label39 As System.Windows.Forms.Label
+    Friend WithEvents TXT_FS_TOE As System.Windows.Forms.TextBox
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents CHK_FS_Toe_Length As System.Windows.Forms.CheckBox
+    Friend WithEvents PAN_TOE_FS_Length As System.Windows.Forms.Panel
+    Friend WithEvents Label40 As System.Windows.Forms.Label
+    Friend WithEvents TXT_FS_toe_Length As System.Windows.Forms.TextBox
+    Friend WithEvents Panel4 As System.Windows.Forms.Panel
+    Friend WithEvents CHK_FS_Toe_Rotation As System.Windows.Forms.CheckBox
+    Friend WithEvents PAN_FS_Toe_Rotation As System.Windows.Forms.Panel
+    Friend WithEvents Label41 As System.Windows.Forms.Label
+    Friend WithEvents TXT_FS_toe_Rotation As System.Windows.Forms.TextBox
+    Friend WithEvents Panel5 As System.Windows.Forms.Panel
+    Friend WithEvents CHK_FS_toe_Passive As System.Windows.Forms.CheckBox
+    Friend WithEvents PAN_FS_toe_Passive As System.Windows.Forms.Panel
+    Friend WithEvents Label42 As System.Windows.Forms.Label
+    Friend WithEvents TXT_FS_toe_Passive As System.Windows.Forms.TextBox
+    Friend WithEvents Panel7 As System.Windows.Forms.Panel
+    Friend WithEvents CHK_FS_toe_Cantilever As System.Windows.Forms.CheckBox
+    Friend WithEvents PAN_FS_toe_Cantilever As System.Windows.Forms.Panel
+    Friend WithEvents Label43 As System.Windows.Forms.Label
+    Friend WithEvents TXT_FS_toe_Cantilever As System.Windows.Forms.TextBox
+    Friend WithEvents Panel8 As System.Windows.Forms.Panel
+    Friend WithEvents CHK_FS_toe_Cantilever_L As System.Windows.Forms.CheckBox
+    Friend WithEvents PAN_FS_toe_Cantilever_L As System.Windows.Forms.Panel
+    Friend WithEvents Label44 As System.Windows.Forms.Label
+    Friend WithEvents TXT_FS_toe_Cantilever_L As System.Windows.Forms.TextBox
+    Friend WithEvents Panel9 As System.Windows.Forms.Panel
+End Class
+End Namespace

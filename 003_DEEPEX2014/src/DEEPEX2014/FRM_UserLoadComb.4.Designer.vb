@@ -1,0 +1,73 @@
+Namespace DEEPEX2014
+Partial Class FRM_UserLoadComb
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents CHK_FS_toe_Circular As System.Windows.Forms.CheckBox
+    Friend WithEvents PAN_FS_toe_Circular As System.Windows.Forms.Panel
+    Friend WithEvents Label45 As System.Windows.Forms.Label
+    Friend WithEvents TXT_FS_toe_Circular As System.Windows.Forms.TextBox
+    Friend WithEvents Panel10 As System.Windows.Forms.Panel
+    Friend WithEvents CHK_FS_Basal As System.Windows.Forms.CheckBox
+    Friend WithEvents PAN_FS_Basal As System.Windows.Forms.Panel
+    Friend WithEvents Label46 As System.Windows.Forms.Label
+    Friend WithEvents TXT_FS_Basal As System.Windows.Forms.TextBox
+    Friend WithEvents Panel11 As System.Windows.Forms.Panel
+    Friend WithEvents CHK_FS_Basal_Prandtl As System.Windows.Forms.CheckBox
+    Friend WithEvents PAN_FS_Basal_Prandtl As System.Windows.Forms.Panel
+    Friend WithEvents Label47 As System.Windows.Forms.Label
+    Friend WithEvents TXT_FS_Basal_Prandtl As System.Windows.Forms.TextBox
+    Friend WithEvents Panel12 As System.Windows.Forms.Panel
+    Friend WithEvents CHK_FS_Basal_PrandtlCN As System.Windows.Forms.CheckBox
+    Friend WithEvents PAN_FS_Basal_PrandtlCN As System.Windows.Forms.Panel
+    Friend WithEvents Label48 As System.Windows.Forms.Label
+    Friend WithEvents TXT_FS_Basal_PrandtlCN As System.Windows.Forms.TextBox
+    Friend WithEvents Panel13 As System.Windows.Forms.Panel
+    Friend WithEvents CHK_FS_Basal_Circular As System.Windows.Forms.CheckBox
+    Friend WithEvents PAN_FS_Basal_Circular As System.Windows.Forms.Panel
+    Friend WithEvents Label49 As System.Windows.Forms.Label
+    Friend WithEvents TXT_FS_Basal_Circular As System.Windows.Forms.TextBox
+    Friend WithEvents Panel14 As System.Windows.Forms.Panel
+    Friend WithEvents CHK_FS_HYD As System.Windows.Forms.CheckBox
+    Friend WithEvents PAN_FS_HYD As System.Windows.Forms.Panel
+    Friend WithEvents Label50 As System.Windows.Forms.Label
+    Friend WithEvents TXT_FS_HYD As System.Windows.Forms.TextBox
+    Friend WithEvents CHK_UseActiveFactorBelowExcavation As System.Windows.Forms.CheckBox
+    Friend WithEvents Label52 As System.Windows.Forms.Label
+    Friend WithEvents TXT_F_Sliding As System.Windows.Forms.TextBox
+    Friend WithEvents Label51 As System.Windows.Forms.Label
+    Friend WithEvents TXT_F_Bearing As System.Windows.Forms.TextBox
+    Friend WithEvents Label54 As System.Windows.Forms.Label
+    Friend WithEvents TXT_F_BearingMSE As System.Windows.Forms.TextBox
+    Friend WithEvents PAN_CUSTOM_GRAVITY_FACTORS As System.Windows.Forms.Panel
+    Friend WithEvents CHK_UseCustomGravityWallFactors As System.Windows.Forms.CheckBox
+    Friend WithEvents Label53 As System.Windows.Forms.Label
+    Friend WithEvents TXT_F_gWall_Sliding As System.Windows.Forms.TextBox
+    Friend WithEvents Label55 As System.Windows.Forms.Label
+    Friend WithEvents TXT_F_gWall_Bearing As System.Windows.Forms.TextBox
+    Friend WithEvents Label56 As System.Windows.Forms.Label
+    Friend WithEvents TXT_F_gBackFill_Sliding As System.Windows.Forms.TextBox
+    Friend WithEvents Label57 As System.Windows.Forms.Label
+    Friend WithEvents TXT_F_gBackFill_Bearing As System.Windows.Forms.TextBox
+    Friend WithEvents CHK_UseFS_STR_Nails As System.Windows.Forms.CheckBox
+    Friend WithEvents PAN_UseFS_STR_Nails As System.Windows.Forms.Panel
+    Friend WithEvents Label58 As System.Windows.Forms.Label
+    Friend WithEvents TXT_FS_STR_NAILS As System.Windows.Forms.TextBox
+    Friend WithEvents PAN_SoilReinforcement_STR As System.Windows.Forms.Panel
+    Friend WithEvents CHK_UseSoilReinf_FS As System.Windows.Forms.CheckBox
+    Friend WithEvents Label60 As System.Windows.Forms.Label
+    Friend WithEvents TXT_FS_SteelStrip_Eq As System.Windows.Forms.TextBox
+    Friend WithEvents Label59 As System.Windows.Forms.Label
+    Friend WithEvents TXT_FS_SteelStrip_Static As System.Windows.Forms.TextBox
+    Friend WithEvents Label61 As System.Windows.Forms.Label
+    Friend WithEvents TXT_FS_SteelGrid_EQ As System.Windows.Forms.TextBox
+    Friend WithEvents Label62 As System.Windows.Forms.Label
+    Friend WithEvents TXT_FS_SteelGrid_Static As System.Windows.Forms.TextBox
+    Friend WithEvents Label63 As System.Windows.Forms.Label
+    Friend WithEvents TXT_FS_Geosynthetics_EQ As System.Windows.Forms.TextBox
+    Friend WithEvents Label64 As System.Windows.Forms.Label
+    Friend WithEvents TXT_FS_Geosynthetics_Static As System.Windows.Forms.TextBox
+    Friend WithEvents PAN_SOIL_REINF_GEO As System.Windows.Forms.Panel
+    Friend WithEvents CHK_UseSoilReinf_FS_GEO As System.Windows.Forms.CheckBox
+    Friend WithEvents Label65 As System.Windows.Forms.Label
+End Class
+End Namespace

@@ -1,0 +1,60 @@
+Namespace DEEPEX2014
+Partial Class FRM_Wall
+    Inherits System.Windows.Forms.Form
+
+    Private WithEvents TXT_LAG_SteelFy As Elegant.Ui.TextBox
+    Private WithEvents TXT_LAG_SteelT As Elegant.Ui.TextBox
+    Private WithEvents Label127 As Elegant.Ui.Label
+    Private WithEvents Label130 As Elegant.Ui.Label
+    Private WithEvents RB_Lag_Steel As Elegant.Ui.RadioButton
+    Friend WithEvents ChineseCodeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ChineseCodeSactSwallToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+
+    Friend WithEvents TabBoxSheetPiles As Windows.Forms.TabPage
+    Private WithEvents RB_BoxSheetPile As Elegant.Ui.RadioButton
+    Friend WithEvents GroupBox6 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox13 As System.Windows.Forms.GroupBox
+    Private WithEvents TXT_BSheetBase_h As Elegant.Ui.TextBox
+    Friend WithEvents Label146 As Label
+    Friend WithEvents LAB_DX82 As Label
+    Friend WithEvents LAB_DX83 As Label
+    Friend WithEvents LAB_DX84 As Label
+    Friend WithEvents LAB_A82 As Label
+    Friend WithEvents Label140 As Label
+    Private WithEvents TXT_BSheetBase_alpha As Elegant.Ui.TextBox
+    Friend WithEvents Label132 As Label
+    Private WithEvents TXT_BSheetBase_tw As Elegant.Ui.TextBox
+    Friend WithEvents Label137 As Label
+    Friend WithEvents Label133 As Label
+    Friend WithEvents LAB_DX85 As Label
+    Friend WithEvents Label136 As Label
+    Private WithEvents TXT_BSheetBase_b As Elegant.Ui.TextBox
+    Friend WithEvents Label139 As Label
+    Private WithEvents TXT_BSheetBase_A As Elegant.Ui.TextBox
+    Private WithEvents TXT_BSheetBase_tf As Elegant.Ui.TextBox
+    Friend WithEvents Label129 As Label
+    Private WithEvents TXT_LxUnbrace3 As Elegant.Ui.TextBox
+    Friend WithEvents Label131 As Label
+    Friend WithEvents Label134 As Label
+    Private WithEvents Button4 As Elegant.Ui.Button
+    Friend WithEvents GroupBox16 As GroupBox
+    Friend WithEvents LAB_A80 As Label
+    Friend WithEvents Label155 As Label
+    Private WithEvents TXT_BoxSheet_A As Elegant.Ui.TextBox
+    Private WithEvents TXT_BoxSheet_h As Elegant.Ui.TextBox
+    Friend WithEvents LAB_DX80 As Label
+    Private WithEvents DropDown1 As Elegant.Ui.DropDown
+    Private WithEvents TXT_BoxSheet_Interlock As Elegant.Ui.TextBox
+    Friend WithEvents LAB_DX81 As Label
+    Friend WithEvents Label128 As Label
+    Friend WithEvents Label152 As Label
+    Private WithEvents TXT_BoxSheet_Sxx As Elegant.Ui.TextBox
+    Friend WithEvents Label153 As Label
+    Private WithEvents TXT_BoxSheet_Ixx As Elegant.Ui.TextBox
+    Friend WithEvents LAB_SX80 As Label
+    Private WithEvents TXT_BoxSheet_b As Elegant.Ui.TextBox
+    Friend WithEvents Label142 As Label
+    Friend WithEvents Label148 As Label
+    Friend WithEvents LAB_IX80 As Label
+End Class
+End Namespace

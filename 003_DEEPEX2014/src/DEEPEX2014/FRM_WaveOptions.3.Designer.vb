@@ -1,0 +1,70 @@
+Namespace DEEPEX2014
+Partial Class FRM_WaveOptions
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents RB_Apply_ToStage As System.Windows.Forms.RadioButton
+    Friend WithEvents RB_ApplyToAll As System.Windows.Forms.RadioButton
+    Friend WithEvents CBX_ApplyToWalls As System.Windows.Forms.ComboBox
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents PAN_OPTS As System.Windows.Forms.Panel
+    Friend WithEvents LAB_L11 As System.Windows.Forms.Label
+    Friend WithEvents Label35 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Hsi As System.Windows.Forms.TextBox
+    Friend WithEvents PAN_HSI As System.Windows.Forms.Panel
+    Friend WithEvents Label34 As System.Windows.Forms.Label
+    Friend WithEvents CBX_BrokenTop As System.Windows.Forms.ComboBox
+    Friend WithEvents Label36 As System.Windows.Forms.Label
+    Friend WithEvents CBX_RubbleMound As System.Windows.Forms.ComboBox
+    Friend WithEvents BTN_SELECT_CEM As Elegant.Ui.Button
+    Friend WithEvents PAN_LOW_WAVE_FACTOR As System.Windows.Forms.Panel
+    Friend WithEvents Label37 As System.Windows.Forms.Label
+    Friend WithEvents TXT_LowWaveFactor As System.Windows.Forms.TextBox
+    Friend WithEvents CHK_UseLowWaveFactor As System.Windows.Forms.CheckBox
+    Friend WithEvents PAN_LOW_METHOD As System.Windows.Forms.Panel
+    Friend WithEvents Label38 As System.Windows.Forms.Label
+    Friend WithEvents CBX_METHOD_SEAWARD As System.Windows.Forms.ComboBox
+    Friend WithEvents CHK_LowWaveUplift As System.Windows.Forms.CheckBox
+    Friend WithEvents CHK_LowWaveBase_LandwardValue As System.Windows.Forms.CheckBox
+    Friend WithEvents LAB_L7 As System.Windows.Forms.Label
+    Friend WithEvents Label39 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Hmo As TextBox
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Cr As System.Windows.Forms.TextBox
+    Private WithEvents BTN_Cr_EST As Elegant.Ui.Button
+    Friend WithEvents CNTM_Cr As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents Cr07To09ForLittleBreakingAndLowMoundsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Cr05To07ForHeavyBreakingAndorLargeMoundsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Cr09Overtopping1RcHs3ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Label40 As System.Windows.Forms.Label
+    Friend WithEvents CBX_Overtopping As System.Windows.Forms.ComboBox
+    Friend WithEvents PAN_FORESHORE As System.Windows.Forms.Panel
+    Friend WithEvents Label41 As System.Windows.Forms.Label
+    Friend WithEvents CBX_ForeShore As System.Windows.Forms.ComboBox
+    Friend WithEvents PAN_ASCE As System.Windows.Forms.Panel
+    Friend WithEvents PAN_CP As System.Windows.Forms.Panel
+    Friend WithEvents Label44 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Cp As System.Windows.Forms.TextBox
+    Friend WithEvents Label42 As System.Windows.Forms.Label
+    Friend WithEvents CBX_ASCE_7_RISKCATEGORY As System.Windows.Forms.ComboBox
+    Friend WithEvents CHK_IsBreakingWave As System.Windows.Forms.CheckBox
+    Friend WithEvents Label43 As System.Windows.Forms.Label
+    Friend WithEvents CBX_WaveRunUp As System.Windows.Forms.ComboBox
+    Friend WithEvents PAN_WaveRunup As System.Windows.Forms.Panel
+    Friend WithEvents Label45 As Label
+    Friend WithEvents CBX_SurfaceRough As ComboBox
+    Friend WithEvents Label46 As Label
+    Friend WithEvents CBX_RoughnessMethod As ComboBox
+    Friend WithEvents PAN_UserRoughness As Panel
+    Friend WithEvents Label48 As Label
+    Friend WithEvents TXT_RoughnessUser As TextBox
+    Friend WithEvents Label49 As Label
+    Friend WithEvents Label47 As Label
+    Friend WithEvents TXT_nPercent As TextBox
+    Friend WithEvents Label50 As Label
+    Friend WithEvents CBX_ArmorType As ComboBox
+    Friend WithEvents Label51 As Label
+    Friend WithEvents CBX_WaveRunup_ImpactMethod As ComboBox
+    Friend WithEvents PAN_MARTINS As Panel
+    Friend WithEvents CBX_MartinsMode As ComboBox
+End Class
+End Namespace

@@ -1,0 +1,77 @@
+Namespace DEEPEX2014
+Partial Class FRM_Wizard
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents PAN_MSE_BLOCK_OFF As System.Windows.Forms.Panel
+    Friend WithEvents LAB_DX10 As Elegant.Ui.Label
+    Friend WithEvents TXT_MSE_BlockOffset As Elegant.Ui.TextBox
+    Friend WithEvents Label104 As Elegant.Ui.Label
+    Friend WithEvents LAB_L54 As Elegant.Ui.Label
+    Friend WithEvents TXT_MSE_BlockWidth As Elegant.Ui.TextBox
+    Friend WithEvents Label103 As Elegant.Ui.Label
+    Friend WithEvents Label105 As Elegant.Ui.Label
+    Friend WithEvents Label99 As Elegant.Ui.Label
+    Friend WithEvents CBX_MSE_RSTEP As System.Windows.Forms.ComboBox
+    Friend WithEvents PAN_QUAY_EMB1 As System.Windows.Forms.Panel
+    Friend WithEvents PAN_QUAY_EXC As System.Windows.Forms.Panel
+    Friend WithEvents CHK_QUAY_EXTEND_BASE As System.Windows.Forms.CheckBox
+    Friend WithEvents Label106f As Elegant.Ui.Label
+    Friend WithEvents LAB_L101 As Elegant.Ui.Label
+    Friend WithEvents TXT_QuayHexc As Elegant.Ui.TextBox
+    Friend WithEvents Label106 As Elegant.Ui.Label
+    Friend WithEvents LAB_L102 As Elegant.Ui.Label
+    Friend WithEvents TXT_QuayBaseExtend As Elegant.Ui.TextBox
+    Friend WithEvents CHK_QUAY_EXTEND_APRON As System.Windows.Forms.CheckBox
+    Friend WithEvents PAN_QUAY_APRON_EXTENSION As System.Windows.Forms.Panel
+    Friend WithEvents Label107 As Elegant.Ui.Label
+    Friend WithEvents LAB_L104 As Elegant.Ui.Label
+    Friend WithEvents TXT_QuayApronExtend As Elegant.Ui.TextBox
+    Friend WithEvents Label109d As Elegant.Ui.Label
+    Friend WithEvents LAB_L103 As Elegant.Ui.Label
+    Friend WithEvents TXT_QuayHapr As Elegant.Ui.TextBox
+    Friend WithEvents BTN_EDIT_3DPOINTS As Elegant.Ui.Button
+    Friend WithEvents PAN_SEG_TIEBACKS As System.Windows.Forms.Panel
+    Friend WithEvents Panel12 As System.Windows.Forms.Panel
+    Friend WithEvents GRB_SPLAY_SETUP As System.Windows.Forms.GroupBox
+    Friend WithEvents GRB_SPLAY_DATA As System.Windows.Forms.GroupBox
+    Friend WithEvents CHK_USE_SPLAYS As System.Windows.Forms.CheckBox
+    Friend WithEvents Panel11 As System.Windows.Forms.Panel
+    Friend WithEvents Label108 As Elegant.Ui.Label
+    Friend WithEvents Panel13 As System.Windows.Forms.Panel
+    Friend WithEvents BTN_SPLAY As Elegant.Ui.Button
+    Friend WithEvents CBX_SPLAYS As System.Windows.Forms.ComboBox
+    Friend WithEvents LAB_L92 As Elegant.Ui.Label
+    Friend WithEvents TXT_SPLAY_MAIN_STRUT_SPACING As Elegant.Ui.TextBox
+    Friend WithEvents Label110 As Elegant.Ui.Label
+    Friend WithEvents LAB_L91 As Elegant.Ui.Label
+    Friend WithEvents TXT_SplayOffset As Elegant.Ui.TextBox
+    Friend WithEvents Label109 As Elegant.Ui.Label
+    Friend WithEvents CHK_SegUnderPin_TiebacksAfterExc As System.Windows.Forms.CheckBox
+    Friend WithEvents CHK_UseSoilNails As System.Windows.Forms.CheckBox
+    Friend WithEvents CHK_UseFShyd As System.Windows.Forms.CheckBox
+    Friend WithEvents CHK_UseAxialFSgeo As System.Windows.Forms.CheckBox
+    Friend WithEvents PAN_CUSTOM_APP_H As System.Windows.Forms.Panel
+    Friend WithEvents Label112 As System.Windows.Forms.Label
+    Friend WithEvents TXT_HtriTOP As Elegant.Ui.TextBox
+    Friend WithEvents Label111 As System.Windows.Forms.Label
+    Friend WithEvents TXT_mHexc As Elegant.Ui.TextBox
+    Friend WithEvents TXT_HtriBOT As Elegant.Ui.TextBox
+    Friend WithEvents Label113 As Elegant.Ui.Label
+    Friend WithEvents Label114 As System.Windows.Forms.Label
+    Friend WithEvents Label115 As Elegant.Ui.Label
+    Friend WithEvents Label116 As System.Windows.Forms.Label
+    Friend WithEvents CBX_CantileverPressures As System.Windows.Forms.ComboBox
+    Friend WithEvents Label117 As System.Windows.Forms.Label
+    Friend WithEvents CBX_ResistingPressures As System.Windows.Forms.ComboBox
+    Friend WithEvents PAN_RESIST_PRESSURES As System.Windows.Forms.Panel
+    Friend WithEvents PAN_LF_Ko As System.Windows.Forms.Panel
+    Friend WithEvents Label119 As System.Windows.Forms.Label
+    Friend WithEvents TXT_RES_KoLF As Elegant.Ui.TextBox
+    Friend WithEvents PAN_FS_PASS As System.Windows.Forms.Panel
+    Friend WithEvents Label118 As System.Windows.Forms.Label
+    Friend WithEvents TXT_FS_PASS As Elegant.Ui.TextBox
+    Friend WithEvents PAN_PASSIVE_MAX As System.Windows.Forms.Panel
+    Friend WithEvents Label120 As System.Windows.Forms.Label
+    Friend WithEvents TXT_PassiveMax As Elegant.Ui.TextBox
+End Class
+End Namespace

@@ -1,0 +1,85 @@
+Namespace DEEPEX2014
+Partial Class FRM_femSoilMaterials
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label103 As Label
+    Friend WithEvents TXT_SCHANZ_SH_Rf As TextBox
+    Friend WithEvents LBL_FU31 As Label
+    Friend WithEvents LBL_FU30 As Label
+    Friend WithEvents LBL_FU29 As Label
+    Friend WithEvents LBL_FU28 As Label
+    Friend WithEvents Label108 As Label
+    Friend WithEvents TXT_SCHANZ_SH_vur As TextBox
+    Friend WithEvents Label109 As Label
+    Friend WithEvents Label110 As Label
+    Friend WithEvents TXT_SCHANZ_SH_pref As TextBox
+    Friend WithEvents TXT_SCHANZ_SH_m As TextBox
+    Friend WithEvents Label111 As Label
+    Friend WithEvents TXT_SCHANZ_SH_Eur As TextBox
+    Friend WithEvents Label112 As Label
+    Friend WithEvents TXT_SCHANZ_SH_Eoed As TextBox
+    Friend WithEvents Label113 As Label
+    Friend WithEvents TXT_SCHANZ_SH_E50 As TextBox
+    Friend WithEvents GroupBox20 As GroupBox
+    Friend WithEvents LBL_FU27 As Label
+    Friend WithEvents Label115 As Label
+    Friend WithEvents Label116 As Label
+    Friend WithEvents Label117 As Label
+    Friend WithEvents TXT_SCHANZ_SH_C As TextBox
+    Friend WithEvents Label118 As Label
+    Friend WithEvents TXT_SCHANZ_SH_PSI As TextBox
+    Friend WithEvents Label119 As Label
+    Friend WithEvents TXT_SCHANZ_SH_PHI As TextBox
+    Friend WithEvents CBX_drainage As System.Windows.Forms.ComboBox
+    Friend WithEvents Label87 As System.Windows.Forms.Label
+    Friend WithEvents LBL_FU32 As System.Windows.Forms.Label
+    Friend WithEvents UN1 As System.Windows.Forms.Label
+    Friend WithEvents TXT_MC_SU As System.Windows.Forms.TextBox
+    Friend WithEvents LBL_FU36 As System.Windows.Forms.Label
+    Friend WithEvents UN5 As System.Windows.Forms.Label
+    Friend WithEvents TXT_DP_su As System.Windows.Forms.TextBox
+    Friend WithEvents LBL_FU35 As System.Windows.Forms.Label
+    Friend WithEvents UN4 As System.Windows.Forms.Label
+    Friend WithEvents TXT_HSSMALL_SU As System.Windows.Forms.TextBox
+    Friend WithEvents LBL_FU34 As System.Windows.Forms.Label
+    Friend WithEvents UN3 As System.Windows.Forms.Label
+    Friend WithEvents TXT_SH_SU As System.Windows.Forms.TextBox
+    Friend WithEvents LBL_FU33 As System.Windows.Forms.Label
+    Friend WithEvents UN2 As System.Windows.Forms.Label
+    Friend WithEvents TXT_MMC_SU As System.Windows.Forms.TextBox
+    Friend WithEvents LBL_FU37 As System.Windows.Forms.Label
+    Friend WithEvents UN6 As System.Windows.Forms.Label
+    Friend WithEvents TXT_MATSUOKA_SH_SU As System.Windows.Forms.TextBox
+    Friend WithEvents LBL_FU38 As System.Windows.Forms.Label
+    Friend WithEvents UN7 As System.Windows.Forms.Label
+    Friend WithEvents TXT_SCHANZ_SH_su As System.Windows.Forms.TextBox
+    Friend WithEvents tabTailingModels As System.Windows.Forms.TabPage
+    Friend WithEvents GRB_CRITICAL As System.Windows.Forms.GroupBox
+    Friend WithEvents GRB_BoundingParameters As System.Windows.Forms.GroupBox
+    Friend WithEvents GRB_Norsand As System.Windows.Forms.GroupBox
+    Friend WithEvents Label97 As System.Windows.Forms.Label
+    Friend WithEvents TXT_R_bs As System.Windows.Forms.TextBox
+    Friend WithEvents Label90 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Gamma_cls As System.Windows.Forms.TextBox
+    Friend WithEvents Label89 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Lamda_CSL As System.Windows.Forms.TextBox
+    Friend WithEvents Label88 As System.Windows.Forms.Label
+    Friend WithEvents TXT_mcs As System.Windows.Forms.TextBox
+    Friend WithEvents Label104 As System.Windows.Forms.Label
+    Friend WithEvents TXT_N_Bs As System.Windows.Forms.TextBox
+    Friend WithEvents Label105 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Kappa_BS As System.Windows.Forms.TextBox
+    Friend WithEvents Label106 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Kd_BS As System.Windows.Forms.TextBox
+    Friend WithEvents Label107 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Gref_Norsand As System.Windows.Forms.TextBox
+    Friend WithEvents Label120 As System.Windows.Forms.Label
+    Friend WithEvents TXT_nu_bs As System.Windows.Forms.TextBox
+    Friend WithEvents Label114 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Gexp_Norsand As System.Windows.Forms.TextBox
+    Friend WithEvents Label121 As System.Windows.Forms.Label
+    Friend WithEvents TXT_N_ns As System.Windows.Forms.TextBox
+    Friend WithEvents Label122 As System.Windows.Forms.Label
+
+End Class
+End Namespace

@@ -1,0 +1,4 @@
+Namespace DEEPEX2014
+Partial Module MOD_DeepCalculator
+End Module
+End Namespace

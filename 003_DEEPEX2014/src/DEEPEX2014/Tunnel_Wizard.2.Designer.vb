@@ -1,0 +1,80 @@
+Namespace DEEPEX2014
+Partial Class Tunnel_Wizard
+    Inherits System.Windows.Forms.Form
+
+
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents CBX_tunnelType As System.Windows.Forms.ComboBox
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents TAB_tunneltype As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage3 As System.Windows.Forms.TabPage
+    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents LBL_L1 As System.Windows.Forms.Label
+    Friend WithEvents TXT_TBM_radius As System.Windows.Forms.TextBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents CBX_TBM_finallining As System.Windows.Forms.ComboBox
+    Friend WithEvents GroupBox5 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents CBX_TBM_startingstage As System.Windows.Forms.ComboBox
+    Friend WithEvents GroupBox6 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents CBX_TBM_constructionMethod As System.Windows.Forms.ComboBox
+    Friend WithEvents pic_tbm_side As System.Windows.Forms.PictureBox
+    Friend WithEvents TAB_tbm As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage4 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage5 As System.Windows.Forms.TabPage
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents TXT_TBM1_totalsoilloss As System.Windows.Forms.TextBox
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents LBL_stress1 As System.Windows.Forms.Label
+    Friend WithEvents TXT_pgrout As System.Windows.Forms.TextBox
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents TXT_stage2soilloss As System.Windows.Forms.TextBox
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents CBX_TBM_TBMlining As System.Windows.Forms.ComboBox
+    Friend WithEvents BTNOk As System.Windows.Forms.Button
+    Friend WithEvents BTNCancel As System.Windows.Forms.Button
+    Friend WithEvents BTN_TBM_EDITSECTION As System.Windows.Forms.Button
+    Friend WithEvents LBL_L3 As System.Windows.Forms.Label
+    Friend WithEvents TXT_tbm_zc As System.Windows.Forms.TextBox
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents LBL_L2 As System.Windows.Forms.Label
+    Friend WithEvents txt_tbm_xc As System.Windows.Forms.TextBox
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox8 As System.Windows.Forms.GroupBox
+    Friend WithEvents PCB_SEM_section As System.Windows.Forms.PictureBox
+    Friend WithEvents GroupBox9 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox10 As System.Windows.Forms.GroupBox
+    Friend WithEvents LBL_L9 As System.Windows.Forms.Label
+    Friend WithEvents TXT_SEM_zo As System.Windows.Forms.TextBox
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents LBL_L8 As System.Windows.Forms.Label
+    Friend WithEvents TXT_SEM_xo As System.Windows.Forms.TextBox
+    Friend WithEvents Label23 As System.Windows.Forms.Label
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents CBX_SEM_constructiontype As System.Windows.Forms.ComboBox
+    Friend WithEvents Label25 As System.Windows.Forms.Label
+    Friend WithEvents CBX_SEM_startingstage As System.Windows.Forms.ComboBox
+    Friend WithEvents TAB_SEM_shape As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage8 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage9 As System.Windows.Forms.TabPage
+    Friend WithEvents TAB_SEM_constructiontype As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage10 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage11 As System.Windows.Forms.TabPage
+    Friend WithEvents CBX_SEM_shape As System.Windows.Forms.ComboBox
+    Friend WithEvents GroupBox7 As System.Windows.Forms.GroupBox
+    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+    Friend WithEvents GroupBox11 As System.Windows.Forms.GroupBox
+    Friend WithEvents LBL_L6 As System.Windows.Forms.Label
+    Friend WithEvents TXT_HDD_zc As System.Windows.Forms.TextBox
+    Friend WithEvents Label32 As System.Windows.Forms.Label
+    Friend WithEvents LBL_L5 As System.Windows.Forms.Label
+    Friend WithEvents TXT_HDD_xc As System.Windows.Forms.TextBox
+    Friend WithEvents Label42 As System.Windows.Forms.Label
+End Class
+End Namespace

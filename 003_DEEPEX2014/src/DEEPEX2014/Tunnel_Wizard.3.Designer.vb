@@ -1,0 +1,74 @@
+Namespace DEEPEX2014
+Partial Class Tunnel_Wizard
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Label43 As Label
+    Friend WithEvents CBX_HDD_startingstage As ComboBox
+    Friend WithEvents GroupBox12 As GroupBox
+    Friend WithEvents BTN_HDD_editsection As Button
+    Friend WithEvents LBL_L4 As Label
+    Friend WithEvents TXT_HDD_pipeRadius As TextBox
+    Friend WithEvents Label45 As Label
+    Friend WithEvents Label46 As Label
+    Friend WithEvents CBX_HDD_pipesection As ComboBox
+    Friend WithEvents LBL_stress2 As Label
+    Friend WithEvents TXT_HDD_pilotPre As TextBox
+    Friend WithEvents Label37 As Label
+    Friend WithEvents LBL_L7 As Label
+    Friend WithEvents TXT_HDD_pilotRadius As TextBox
+    Friend WithEvents Label35 As Label
+    Friend WithEvents LBL_stress3 As Label
+    Friend WithEvents TXT_HDD_roamPress As TextBox
+    Friend WithEvents Label39 As Label
+    Friend WithEvents Label50 As Label
+    Friend WithEvents CBX_SEM_SH_ExcSteps As ComboBox
+    Friend WithEvents GRB_rockbolt As GroupBox
+    Friend WithEvents BTN_SEM_editRockboltSection As Button
+    Friend WithEvents Label53 As Label
+    Friend WithEvents LBL_L19 As Label
+    Friend WithEvents CBX_SEM_rockboltsection As ComboBox
+    Friend WithEvents Label52 As Label
+    Friend WithEvents TXT_SEM_rockboltDepth As TextBox
+    Friend WithEvents Label44 As Label
+    Friend WithEvents CHK_useRockbolts As CheckBox
+    Friend WithEvents LBL_L13 As Label
+    Friend WithEvents TXT_SEM_HS_Hb As TextBox
+    Friend WithEvents Label21 As Label
+    Friend WithEvents LBL_L12 As Label
+    Friend WithEvents TXT_SEM_HS_Wb As TextBox
+    Friend WithEvents Label34 As Label
+    Friend WithEvents LBL_L11 As Label
+    Friend WithEvents TXT_SEM_HS_H As TextBox
+    Friend WithEvents Label38 As Label
+    Friend WithEvents LBL_L10 As Label
+    Friend WithEvents TXT_SEM_HS_W As TextBox
+    Friend WithEvents Label41 As Label
+    Friend WithEvents DataGridView1 As DataGridView
+    Friend WithEvents TAB_SEM_excsteps As TabControl
+    Friend WithEvents TabPage6 As TabPage
+    Friend WithEvents LBL_k1 As Label
+    Friend WithEvents TXT_SEM_Seq_s_k1 As TextBox
+    Friend WithEvents TXT_SEM_Seq_s_h1 As TextBox
+    Friend WithEvents Label22 As Label
+    Friend WithEvents LBL_L14 As Label
+    Friend WithEvents Label17 As Label
+    Friend WithEvents TabPage7 As TabPage
+    Friend WithEvents LBL_K3 As Label
+    Friend WithEvents TXT_SEM_Seq_d_k2 As TextBox
+    Friend WithEvents TXT_SEM_Seq_d_h2 As TextBox
+    Friend WithEvents TXT_SEM_Seq_d_k1 As TextBox
+    Friend WithEvents TXT_SEM_Seq_d_h1 As TextBox
+    Friend WithEvents Label47 As Label
+    Friend WithEvents LBL_L16 As Label
+    Friend WithEvents Label49 As Label
+    Friend WithEvents LBL_K2 As Label
+    Friend WithEvents Label27 As Label
+    Friend WithEvents LBL_L15 As Label
+    Friend WithEvents Label30 As Label
+    Friend WithEvents TabPage13 As TabPage
+    Friend WithEvents TabPage12 As TabPage
+    Friend WithEvents TabPage14 As TabPage
+    Friend WithEvents BTN_SEM_editLiningSection As Button
+    Friend WithEvents Label9 As Label
+End Class
+End Namespace

@@ -1,0 +1,80 @@
+Namespace DEEPEX2014
+Partial Class frm_Walebeam
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents TabControl1 As TabControl
+    Friend WithEvents TabPage1 As TabPage
+    Friend WithEvents GroupBox3 As GroupBox
+    Friend WithEvents Label5 As Label
+    Friend WithEvents PictureBox2 As PictureBox
+    Friend WithEvents CBX_LoadingType As ComboBox
+    Friend WithEvents RB_UniformLoads As RadioButton
+    Friend WithEvents RB_PointLoads As RadioButton
+    Friend WithEvents TabPage2 As TabPage
+    Friend WithEvents ImageListUniform As ImageList
+    Friend WithEvents ImageListPointLoad As ImageList
+    Friend WithEvents FormFrameSkinner1 As Elegant.Ui.FormFrameSkinner
+    Friend WithEvents Panel1 As Elegant.Ui.Panel
+    Friend WithEvents BTNCancel As Elegant.Ui.Button
+    Friend WithEvents BTNOk As Elegant.Ui.Button
+    Friend WithEvents Panel2 As Elegant.Ui.Panel
+    Friend WithEvents GroupBox2 As GroupBox
+    Friend WithEvents CBX_WaleSections As ComboBox
+    Friend WithEvents Label4 As Label
+    Friend WithEvents GroupBox1 As GroupBox
+    Friend WithEvents TXT_Z As TextBox
+    Friend WithEvents TXT_X As TextBox
+    Friend WithEvents TXT_Name As TextBox
+    Friend WithEvents Label3 As Label
+    Friend WithEvents Label2 As Label
+    Friend WithEvents Label1 As Label
+    Friend WithEvents BTN_EditSection As Elegant.Ui.Button
+    Friend WithEvents GroupBox4 As GroupBox
+    Friend WithEvents Rb_sup2 As RadioButton
+    Friend WithEvents Rb_sup1 As RadioButton
+    Friend WithEvents Rb_sup0 As RadioButton
+    Friend WithEvents TXT_LUser As TextBox
+    Friend WithEvents GroupBox5 As GroupBox
+    Friend WithEvents Rb_Nuser As RadioButton
+    Friend WithEvents Rb_NPercentage As RadioButton
+    Friend WithEvents Rb_N0 As RadioButton
+    Friend WithEvents TXT_NUser As TextBox
+    Friend WithEvents CBX_Percent As ComboBox
+    Friend WithEvents EfgGroupBox6 As GroupBox
+    Friend WithEvents LAB_m6 As Label
+    Friend WithEvents TXT_MsupXX As Label
+    Friend WithEvents Label8 As Label
+    Friend WithEvents LAB_M1 As Label
+    Friend WithEvents label121 As Label
+    Friend WithEvents TXT_MspanXX As Label
+    Friend WithEvents TXT_Paxial As Label
+    Friend WithEvents Label35 As Label
+    Friend WithEvents LAB_F1 As Label
+    Friend WithEvents LAB_M8 As Label
+    Friend WithEvents TXT_MsupYY As Label
+    Friend WithEvents Label10 As Label
+    Friend WithEvents LAB_M7 As Label
+    Friend WithEvents TXT_MspanYY As Label
+    Friend WithEvents Label13 As Label
+    Friend WithEvents EfgGroupBox15 As GroupBox
+    Friend WithEvents LAB_M5 As Label
+    Friend WithEvents TXT_MyULT As Label
+    Friend WithEvents Label25 As Label
+    Friend WithEvents LAB_MyULT As Label
+    Friend WithEvents TXT_PultSTR As Label
+    Friend WithEvents LAB_F7 As Label
+    Friend WithEvents LAB_M3 As Label
+    Friend WithEvents LAB_MxULT As Label
+    Friend WithEvents TXT_MxULT As Label
+    Friend WithEvents EfgGroupBox13 As GroupBox
+    Friend WithEvents TXT_StressCheck As Label
+    Friend WithEvents Label9 As Label
+    Friend WithEvents LAB_L2 As Label
+    Friend WithEvents LAB_L1 As Label
+    Friend WithEvents Label6 As Label
+    Friend WithEvents LAB_l3 As Label
+    Friend WithEvents PAN_CONC_CAP1 As GroupBox
+    Friend WithEvents PAN_STL_CAP As Panel
+
+End Class
+End Namespace

@@ -1,0 +1,76 @@
+Namespace VALRANO
+Partial Class FRM_SlopeOptions
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents FormFrameSkinner1 As Elegant.Ui.FormFrameSkinner
+    Friend WithEvents GroupBox12 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Rot As System.Windows.Forms.TextBox
+    Friend WithEvents Label27 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox13 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox14 As System.Windows.Forms.GroupBox
+    Friend WithEvents CHK_UseSingleRadius As System.Windows.Forms.CheckBox
+    Friend WithEvents LAB_D14 As System.Windows.Forms.Label
+    Friend WithEvents TXT_rSingle As System.Windows.Forms.TextBox
+    Friend WithEvents GroupBox15 As System.Windows.Forms.GroupBox
+    Friend WithEvents CHK_IncludeTiebackOnSliceShear As System.Windows.Forms.CheckBox
+    Friend WithEvents GroupBox16 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents TXT_MP_vEXP As System.Windows.Forms.TextBox
+    Friend WithEvents TXT_MP_mEXP As System.Windows.Forms.TextBox
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents Label28 As System.Windows.Forms.Label
+    Friend WithEvents Label29 As System.Windows.Forms.Label
+    Friend WithEvents TXT_MP_LamdaZero As System.Windows.Forms.TextBox
+    Friend WithEvents TXT_MP_FSinit As System.Windows.Forms.TextBox
+    Friend WithEvents RB_Spencer As System.Windows.Forms.RadioButton
+    Friend WithEvents GRB_ExactCenter As System.Windows.Forms.GroupBox
+    Friend WithEvents TXT_DXX As System.Windows.Forms.TextBox
+    Friend WithEvents Label30 As System.Windows.Forms.Label
+    Friend WithEvents LAB_L20 As System.Windows.Forms.Label
+    Friend WithEvents LAB_L21 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Zc As System.Windows.Forms.TextBox
+    Friend WithEvents Label33 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Xc As System.Windows.Forms.TextBox
+    Friend WithEvents Label34 As System.Windows.Forms.Label
+    Friend WithEvents LAB_L25 As System.Windows.Forms.Label
+    Friend WithEvents TXT_DZZ As System.Windows.Forms.TextBox
+    Friend WithEvents Label35 As System.Windows.Forms.Label
+    Friend WithEvents LAB_L22 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Ystep1 As System.Windows.Forms.TextBox
+    Friend WithEvents Label36 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Xstep1 As System.Windows.Forms.TextBox
+    Friend WithEvents Label31 As System.Windows.Forms.Label
+    Friend WithEvents CHK_UseExactRadius As System.Windows.Forms.CheckBox
+    Friend WithEvents GRB_ExactRadii As System.Windows.Forms.GroupBox
+    Friend WithEvents TXT_Rstart As System.Windows.Forms.TextBox
+    Friend WithEvents Label37 As System.Windows.Forms.Label
+    Friend WithEvents LAB_L24 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Rfin As System.Windows.Forms.TextBox
+    Friend WithEvents LAB_L23 As System.Windows.Forms.Label
+    Friend WithEvents Label40 As System.Windows.Forms.Label
+    Friend WithEvents CHK_SpecifyRcoordinates As System.Windows.Forms.CheckBox
+    Friend WithEvents GRB_CoordinateR As System.Windows.Forms.GroupBox
+    Friend WithEvents LAB_L29 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Z2 As System.Windows.Forms.TextBox
+    Friend WithEvents LAB_L27 As System.Windows.Forms.Label
+    Friend WithEvents TXT_Z1 As System.Windows.Forms.TextBox
+    Friend WithEvents Label44 As System.Windows.Forms.Label
+    Friend WithEvents Label45 As System.Windows.Forms.Label
+    Friend WithEvents LAB_L28 As System.Windows.Forms.Label
+    Friend WithEvents TXT_X2 As System.Windows.Forms.TextBox
+    Friend WithEvents LAB_L26 As System.Windows.Forms.Label
+    Friend WithEvents TXT_X1 As System.Windows.Forms.TextBox
+    Friend WithEvents Label39 As System.Windows.Forms.Label
+    Friend WithEvents Label41 As System.Windows.Forms.Label
+    Friend WithEvents TabPage8 As System.Windows.Forms.TabPage
+    Private WithEvents CHK_UseTensionCrack As Elegant.Ui.CheckBox
+    Friend WithEvents GRB_TensionCrack As System.Windows.Forms.GroupBox
+    Private WithEvents RB_CrackAuto As Elegant.Ui.RadioButton
+    Private WithEvents RB_CrackUser As Elegant.Ui.RadioButton
+    Private WithEvents TXT_CrackD As Elegant.Ui.TextBox
+    Private WithEvents LAB_CrackD As Elegant.Ui.Label
+    Friend WithEvents LAB_L30 As System.Windows.Forms.Label
+End Class
+End Namespace

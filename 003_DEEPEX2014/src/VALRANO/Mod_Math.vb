@@ -1,0 +1,940 @@
+Namespace VALRANO
+Partial Module Mod_Math
+
+
+    ''' <summary>
+    ''' Walks the X–Y polyline backwards, from segment StartI1-1 (the last segment when StartI1 is
+    ''' negative) down to segment endI, and interpolates Y at Xi1 in the first segment containing
+    ''' it. With no match, or on any exception, it returns False with VAL = 0.
+    ''' </summary>
+    Function Find_VALatX_Reverse(ByRef X() As Double, ByRef Y() As Double, ByRef Xi1 As Double, ByRef VAL As Double, ByRef StartI1 As Integer, ByRef endI As Integer) As Boolean
+        Dim i As Integer
+        Dim valok As Boolean
+        Dim iStart As Integer
+        Dim n As Double
+        valok = False
+        iStart = X.GetUpperBound(0)
+        If StartI1 >= 0 Then iStart = StartI1
+        n = 0.0#
+        Dim nV As Integer
+        nV = X.GetUpperBound(0)
+
+        Try
+
+            ' Segment i spans points i and i+1, so endI must be at least 0.
+            For i = iStart - 1 To endI Step -1
+                If X(i) <> X(i + 1) Then
+
+                    'verifico la presenza dxi1
+                    If Xi1 >= Math.Min(X(i), X(i + 1)) And Xi1 <= Math.Max(X(i), X(i + 1)) Then
+
+                        n = Find_VALinBetweenX(Xi1, X(i), Y(i), X(i + 1), Y(i + 1))
+                        valok = True
+                        iStart = i
+                        Exit For
+                    End If
+
+                Else
+                    ' Vertical step at Xi1: the value larger in magnitude wins, the one at index i
+                    ' on a tie.
+                    If Xi1 = X(i) Then
+                        If Math.Abs(Y(i)) >= Math.Abs(Y(i + 1)) Then
+                            n = Y(i)
+                            valok = True
+                            iStart = i
+                            Exit For
+                        Else
+                            iStart = i
+                            n = Y(i + 1)
+                            valok = True
+                            Exit For
+                        End If
+
+
+                    End If
+
+                End If
+
+
+            Next
+
+
+        Catch ex As Exception
+
+        End Try
+
+        VAL = n
+
+        Return valok
+    End Function
+    ''' <summary>
+    ''' Point at distance L from N1 toward N2, using L/Lt as the fraction; Lt is the plan distance
+    ''' while Z is interpolated with the same fraction. Example: Lt = 10, L = 2.5 gives the point a
+    ''' quarter of the way. ExamineLimits False allows extrapolation past either end.
+    ''' </summary>
+    Function Find_NodeBetweenNodes(ByRef N1 As MOD_NodeClass.NODE, ByRef N2 As MOD_NodeClass.NODE, ByRef L As Double, ByRef Nval As MOD_NodeClass.NODE, Optional ByVal ExamineLimits As Boolean = True) As Boolean
+        Dim Lt As Double
+
+        Lt = Node_DistancePlan(N1, N2)
+        If ExamineLimits = True Then
+            If L < 0.0# Or L > Lt Then Return False
+        End If
+        '--------------------------------------
+        Nval.X = N1.X + (L / Lt) * (N2.X - N1.X)
+        Nval.Y = N1.Y + (L / Lt) * (N2.Y - N1.Y)
+        Nval.Z = N1.Z + (L / Lt) * (N2.Z - N1.Z)
+        '--------------------------------------
+        Return True
+
+    End Function
+    Function Find_NodeBetweenNodes3D(ByRef N1 As Node3D, ByRef N2 As Node3D, ByRef L As Double, ByRef Nval As Node3D, Optional ByVal ExamineLimits As Boolean = True) As Boolean
+        Dim Lt As Double
+
+        Lt = Node_DistancePlan(N1, N2)
+        If ExamineLimits = True Then
+            If L < 0.0# Or L > Lt Then Return False
+        End If
+        '--------------------------------------
+        Nval.X = N1.X + (L / Lt) * (N2.X - N1.X)
+        Nval.Y = N1.Y + (L / Lt) * (N2.Y - N1.Y)
+        Nval.Z = N1.Z + (L / Lt) * (N2.Z - N1.Z)
+        '--------------------------------------
+        Return True
+
+    End Function
+
+    ''' <summary>
+    ''' Same as the NODE version, but Lt is the full distance from Node_Distance.
+    ''' </summary>
+    Function Find_NodeBetweenNodes3D_FULL(ByRef N1 As sNodeCl, ByRef N2 As sNodeCl, ByRef L As Double, ByRef Nval As Node3D, Optional ByVal ExamineLimits As Boolean = True) As Boolean
+        Dim Lt As Double
+
+        Lt = Node_Distance(N1, N2)
+        If ExamineLimits = True Then
+            If L < 0.0# Or L > Lt Then Return False
+        End If
+        '--------------------------------------
+        Nval.X = N1.x + (L / Lt) * (N2.x - N1.x)
+        Nval.Y = N1.y + (L / Lt) * (N2.y - N1.y)
+        Nval.Z = N1.z + (L / Lt) * (N2.z - N1.z)
+        '--------------------------------------
+        Return True
+
+    End Function
+
+    Function Find_NodeBetweenNodes3DFull(ByRef N1 As Node3D, ByRef N2 As Node3D, ByRef L As Double, ByRef Nval As Node3D, Optional ByVal ExamineLimits As Boolean = True) As Boolean
+        Dim Lt As Double
+
+        Lt = Node_Distance(N1, N2)
+        If ExamineLimits = True Then
+            If L < 0.0# Or L > Lt Then Return False
+        End If
+        '--------------------------------------
+        Nval.X = N1.X + (L / Lt) * (N2.X - N1.X)
+        Nval.Y = N1.Y + (L / Lt) * (N2.Y - N1.Y)
+        Nval.Z = N1.Z + (L / Lt) * (N2.Z - N1.Z)
+        '--------------------------------------
+        Return True
+
+    End Function
+
+    ''' <summary>
+    ''' Point at distance Soff from (X1,Y1,Z1) toward (X2,Y2,Z2); Soff is not clamped, so values
+    ''' outside [0, length] extrapolate. An axis with equal end coordinates keeps the start value,
+    ''' so a zero-length segment returns the start point rather than NaN from F.
+    ''' </summary>
+    Function Find_PointSegmentFromOffset(ByRef X1 As Double, ByRef Y1 As Double, ByRef Z1 As Double, ByRef X2 As Double, ByRef Y2 As Double, ByRef Z2 As Double, ByRef Soff As Double, ByRef Xi As Double, ByRef Yi As Double, ByRef Zi As Double) As Boolean
+        Dim DD, F As Double
+        Dim r As Boolean = False
+        Try
+            DD = Math.Sqrt((X2 - X1) ^ 2 + (Y2 - Y1) ^ 2 + (Z2 - Z1) ^ 2)
+            F = Soff / DD
+            Xi = X1 : If X1 <> X2 Then Xi = X1 + F * (X2 - X1)
+            Yi = Y1 : If Y1 <> Y2 Then Yi = Y1 + F * (Y2 - Y1)
+            Zi = Z1 : If Z1 <> Z2 Then Zi = Z1 + F * (Z2 - Z1)
+            r = True
+        Catch ex As Exception
+
+        End Try
+        Return r
+    End Function
+
+    ''' <summary>
+    ''' X where the line through the two points crosses Y = 0, not limited to the interval. Example:
+    ''' (0,-2), (4,2) gives slope 1 and Xzero = 2. Equal X is a vertical step: X1 is returned when
+    ''' the values differ or are both zero, otherwise False.
+    ''' </summary>
+    Function Find_ZeroValFromPoints(ByRef X1 As Double, ByRef Y1 As Double, ByRef X2 As Double, ByRef Y2 As Double, ByRef Xzero As Double) As Boolean
+        Dim a, b As Double
+        Dim r As Boolean = False
+
+        If X1 = X2 Then
+            If Y1 = Y2 And Y1 = 0.0# Then
+                Xzero = X1
+                r = True
+            Else
+                If Y1 <> Y2 Then
+                    Xzero = X1
+                    r = True
+                End If
+            End If
+
+        Else
+
+            'AGGIORNO IL COEFFICIENTE ANGOLARE
+            a = (Y2 - Y1) / (X2 - X1)
+            'retta Y1-a(X1-Xzero)
+            'calcolo l'ascissa angolare implicita
+            'Xzero=X1-Y1/a
+            Xzero = X1 - Y1 / a
+            r = True
+        End If
+        Return r
+    End Function
+    Function Find_ZeroValFromNodes(ByRef S1 As MOD_ConcreteDetailSection.sNode, ByRef S2 As MOD_ConcreteDetailSection.sNode, ByRef VAL1 As Double, ByRef VAL2 As Double, ByRef NZERO As MOD_ConcreteDetailSection.sNode) As Boolean
+        Dim nok1, nok2 As Boolean
+        Dim nt As MOD_ConcreteDetailSection.sNode
+        ' The same VAL1/VAL2 drive both coordinates, so x and y sit at the same fraction along
+        ' S1-S2. NZERO is only written on success.
+        nok1 = Find_ZeroValFromPoints(S1.x, VAL1, S2.x, VAL2, nt.x)
+        nok2 = Find_ZeroValFromPoints(S1.y, VAL1, S2.y, VAL2, nt.y)
+        Dim r As Boolean = Nothing
+        If nok1 And nok2 Then
+            r = True
+            NZERO = nt
+        End If
+        Return r
+    End Function
+
+    Function Find_ZeroValFromNodes(ByRef S1 As sNodeCl, ByRef S2 As sNodeCl, ByRef VAL1 As Double, ByRef VAL2 As Double, ByRef NZERO As sNodeCl) As Boolean
+        Dim nok1, nok2 As Boolean
+        Dim nt As New sNodeCl
+
+
+        nok1 = Find_ZeroValFromPoints(S1.x, VAL1, S2.x, VAL2, nt.x)
+        nok2 = Find_ZeroValFromPoints(S1.y, VAL1, S2.y, VAL2, nt.y)
+        Dim r As Boolean = Nothing
+        If nok1 And nok2 Then
+            r = True
+            NZERO = nt
+        End If
+        Return r
+    End Function
+    ''' <summary>
+    ''' Distance of the trapezoid centroid from side a, with parallel sides a and b and height h.
+    ''' Example a = 0, b = 3, h = 3: 6·3/9 = 2. a = b gives h/2; a = b = 0 returns h/2 directly to
+    ''' avoid 0/0.
+    ''' </summary>
+    Function TrapezoidRight_Center(ByRef h As Double, ByRef a As Double, ByRef b As Double) As Double
+        Dim r As Double
+        If a = 0.0# And b = 0.0# Then
+            r = h / 2
+        Else
+
+            Try
+                r = (a + 2 * b) * h / (3 * (a + b))
+            Catch ex As Exception
+                r = h / 2
+            End Try
+
+        End If
+
+        Return r
+    End Function
+
+    ''' <summary>
+    ''' Lists with fewer than 3 points are left unchanged. Walking backwards keeps unvisited indices
+    ''' valid after RemoveAt; in a run of matching points the first is kept.
+    ''' </summary>
+    Public Sub RemoveDuplicateConsecutiveDPoints(ByRef PT As List(Of DPoint))
+
+
+        If PT Is Nothing Then Exit Sub
+        If PT.Count < 3 Then Exit Sub
+
+        For i As Integer = PT.Count - 1 To 1 Step -1
+            If PointsMatch(PT(i), PT(i - 1), 6) Then
+                PT.RemoveAt(i)
+            End If
+        Next
+
+
+    End Sub
+    Sub SwapDpoints(ByRef VAL1 As DPoint, ByRef VAL2 As DPoint)
+        Dim tx, ty As Double
+        tx = VAL2.X
+        ty = VAL2.Y
+        VAL2.X = VAL1.X
+        VAL2.Y = VAL1.Y
+        VAL1.X = tx
+        VAL1.Y = ty
+
+    End Sub
+    ''' <summary>
+    ''' Coordinates are swapped together with IsSurface, Index, TAG and Name; the Node3D overload
+    ''' swaps coordinates only.
+    ''' </summary>
+    Sub SwapNodes(ByRef VAL1 As MOD_NodeClass.NODE, ByRef VAL2 As MOD_NodeClass.NODE)
+        Dim x, y, z As Double
+        x = VAL2.X
+        y = VAL2.Y
+        z = VAL2.Z
+        VAL2.X = VAL1.X
+        VAL2.Y = VAL1.Y
+        VAL2.Z = VAL1.Z
+
+        VAL1.X = x
+        VAL1.Y = y
+        VAL1.Z = z
+
+        SwapValues(VAL2.IsSurface, VAL1.IsSurface)
+        SwapValues(VAL2.Index, VAL1.Index)
+        SwapValues(VAL2.TAG, VAL1.TAG)
+        SwapValues(VAL2.Name, VAL1.Name)
+
+
+    End Sub
+
+    Sub SwapNodes(ByRef VAL1 As Node3D, ByRef VAL2 As Node3D)
+        Dim x, y, z As Double
+        x = VAL2.X
+        y = VAL2.Y
+        z = VAL2.Z
+        VAL2.X = VAL1.X
+        VAL2.Y = VAL1.Y
+        VAL2.Z = VAL1.Z
+
+        VAL1.X = x
+        VAL1.Y = y
+        VAL1.Z = z
+
+    End Sub
+    Sub SwapValues(ByRef VAL1 As Double, ByRef VAL2 As Double)
+        Dim a As Double
+        a = VAL1
+        VAL1 = VAL2
+        VAL2 = a
+    End Sub
+    Sub SwapValues(ByRef VAL1 As Integer, ByRef VAL2 As Integer)
+        Dim a As Integer
+        a = VAL1
+        VAL1 = VAL2
+        VAL2 = a
+    End Sub
+    Sub SwapValues(ByRef VAL1 As String, ByRef VAL2 As String)
+        Dim a As String
+        a = VAL1
+        VAL1 = VAL2
+        VAL2 = a
+    End Sub
+    Sub SwapValues(ByRef VAL1 As Boolean, ByRef VAL2 As Boolean)
+        Dim a As Boolean
+        a = VAL1
+        VAL1 = VAL2
+        VAL2 = a
+    End Sub
+
+    ''' <summary>
+    ''' Inclusive band [VALave - TOL, VALave + TOL]: 10 ± 0.5 accepts 9.5 and 10.5. A negative TOL
+    ''' accepts nothing.
+    ''' </summary>
+    Function VAL_IsWithinTolerance(ByRef VAL As Double, ByRef VALave As Double, ByRef TOL As Double) As Boolean
+
+        If VAL >= VALave - TOL And VAL <= VALave + TOL Then
+            Return True
+        Else
+            Return Nothing
+        End If
+
+    End Function
+
+    ''' <summary>
+    ''' Share of the total for the first of nP segments, each f times the previous: 1 / (1 + f + ...
+    ''' + f^(nP-1)). Example nP = 3, f = 2: 1/7, so the lengths are 1/7, 2/7, 4/7. nP ≤ 1 returns 1;
+    ''' f = 1 gives 1/nP.
+    ''' </summary>
+    Function ExponentialSegmentFactorLength(ByRef nP As Integer, ByRef f As Double) As Double
+        Dim x As Double
+        x = 1
+        For i As Integer = 2 To nP
+            x += f ^ (i - 1)
+        Next
+        Return 1 / x
+    End Function
+
+    ''' <summary>
+    ''' TH and BETA are in radians. BETA = 0 returns 1 whatever TH is, replacing the formula value.
+    ''' </summary>
+    Function TriangleAreaRatioWithBhorizontal(ByRef TH As Double, ByRef BETA As Double) As Double
+        Dim GAMMA As Double
+        Dim r As Double
+        Try
+            GAMMA = pigreco / 2 - TH
+            r = Math.Tan(TH) / (Math.Tan(GAMMA) - Math.Tan(BETA))
+        Catch ex As Exception
+            r = 1.0#
+        End Try
+        If BETA = 0.0# Then r = 1.0#
+        Return r
+    End Function
+
+    ''' <summary>
+    ''' Shoelace formula; Abs makes the result independent of vertex order. Example (0,0), (4,0),
+    ''' (0,3) gives 6.
+    ''' </summary>
+    Function TriangleArea(ByRef A As DeepExLink.Vertex, ByRef B As DeepExLink.Vertex, ByRef C As DeepExLink.Vertex) As Double
+        Return Math.Abs(0.5 * (A.x * (B.y - C.y) + B.x * (C.y - A.y) + C.x * (A.y - B.y)))
+    End Function
+    ''' <summary>
+    ''' Seeds from AA(0), so AA needs at least one element.
+    ''' </summary>
+    Sub FindMaxMinOfArray(ByRef AA() As Double, ByRef MyMax As Double, ByRef MyMin As Double)
+        Dim iV As Integer
+        Dim nV As Integer
+        nV = AA.GetUpperBound(0)
+        MyMax = AA(0)
+        MyMin = AA(0)
+        For iV = 0 To nV
+            MyMax = Math.Max(AA(iV), MyMax)
+            MyMin = Math.Min(AA(iV), MyMin)
+        Next
+
+    End Sub
+    Sub FindMaxMinOfArray(ByRef AA() As Integer, ByRef MyMax As Integer, ByRef MyMin As Integer)
+        Dim iV As Integer
+        Dim nV As Integer
+        nV = AA.GetUpperBound(0)
+        MyMax = AA(0)
+        MyMin = AA(0)
+        For iV = 0 To nV
+            MyMax = Math.Max(AA(iV), MyMax)
+            MyMin = Math.Min(AA(iV), MyMin)
+        Next
+
+    End Sub
+    ''' <summary>
+    ''' Centre offset from corner N2 by radius times the mean of the two unit normals, on the inner
+    ''' side of the turn. Vectors are normalised in single precision; a zero-length segment makes
+    ''' its unit vector NaN. Example N1(0,0), N2(10,0), N3(10,10): normals (0,1) and about (-1,0),
+    ''' centre ≈ (10 - radius/2, radius/2).
+    ''' </summary>
+    Sub FindCircleCenterWithRadius(ByVal N1 As PointF, ByVal N2 As PointF, ByVal N3 As PointF, ByVal radius As Double, ByRef center As PointF)
+        ' Calculate vectors
+        Dim v1 As PointF = New PointF(N2.X - N1.X, N2.Y - N1.Y)
+        Dim v2 As PointF = New PointF(N3.X - N2.X, N3.Y - N2.Y)
+
+        ' Normalize vectors
+        Dim v1Magnitude As Double = Math.Sqrt(v1.X * v1.X + v1.Y * v1.Y)
+        Dim v2Magnitude As Double = Math.Sqrt(v2.X * v2.X + v2.Y * v2.Y)
+        Dim v1Unit As PointF = New PointF(v1.X / CSng(v1Magnitude), v1.Y / CSng(v1Magnitude))
+        Dim v2Unit As PointF = New PointF(v2.X / CSng(v2Magnitude), v2.Y / CSng(v2Magnitude))
+
+        ' Calculate dot product
+        Dim dot As Double = v1Unit.X * v2Unit.X + v1Unit.Y * v2Unit.Y
+
+        ' Calculate angle between vectors in radians
+        Dim angle As Double = Math.Acos(dot)
+
+        ' Calculate rotated vectors
+        Dim a As Double
+        Dim a1 As Double
+        Dim v1_Perp As PointF
+        Dim v2_Perp As PointF
+
+        Dim x001 As Double = v1Unit.X
+        Dim y001 As Double = v1Unit.Y
+        Dim x002 As Double = 0.0#
+        Dim y002 As Double = 0.0#
+        Dim a_1 As Double = FindAnglefromX(x001, y001, x002, y002)
+        v1Unit.Y = y001
+        v1Unit.X = x001
+        ' Direction angle of v1 plus π/2: the left normal of N1→N2.
+        a = a_1 + pigreco / 2
+
+        x001 = v2Unit.X
+        y001 = v2Unit.Y
+        x002 = 0.0#
+        y002 = 0.0#
+        a_1 = FindAnglefromX(x001, y001, x002, y002)
+        v2Unit.Y = y001
+        v2Unit.X = x001
+        a1 = a_1 + pigreco / 2
+
+        v1_Perp = New PointF(Math.Cos(a), Math.Sin(a))
+        v2_Perp = New PointF(Math.Cos(a1), Math.Sin(a1))
+        ' A horizontal direction always gets the upward normal (0,1), whichever way it points
+        ' along X.
+        If v2Unit.Y = 0 Then
+            v2_Perp.X = 0
+            v2_Perp.Y = 1
+
+        End If
+
+        If v1Unit.Y = 0 Then
+            v1_Perp.X = 0
+            v1_Perp.Y = 1
+
+        End If
+        ' Find the cross product of v1Unit and v2Unit
+        Dim cross As Double = v1Unit.X * v2Unit.Y - v1Unit.Y * v2Unit.X
+
+        ' Check if the cross product is positive
+        Dim v1PerpFinal As PointF
+        Dim v2PerpFinal As PointF
+        ' Positive cross means a counterclockwise turn at N2, so the left normals point inside the
+        ' bend; otherwise both flip to the right. Collinear segments (cross = 0) take the flipped
+        ' branch.
+        If cross > 0 Then
+            ' The cross product is positive, so use the original directions
+            v1PerpFinal = v1_Perp
+            v2PerpFinal = v2_Perp
+        Else
+
+
+            ' The cross product is negative, so reverse the directions
+            v1PerpFinal = New PointF(-v1_Perp.X, -v1_Perp.Y)
+            v2PerpFinal = New PointF(-v2_Perp.X, -v2_Perp.Y)
+        End If
+
+
+        ' Find the center of the circle by moving along the rotated vectors from N1 and N2
+        center = New PointF(N2.X + radius * (v1PerpFinal.X + v2PerpFinal.X) / 2, N2.Y + radius * (v1PerpFinal.Y + v2PerpFinal.Y) / 2)
+
+
+    End Sub
+
+    ''' <summary>
+    ''' Fillet centre for the corner N1-N2-N3: the circle of the given radius tangent to both
+    ''' segments, angles in radians. Example N1(0,0), N2(10,0), N3(10,10): tot = π/2, distanceG =
+    ''' radius/tan(π/4) = radius, G = (10-radius, 0), centre = (10-radius, radius).
+    ''' </summary>
+    Sub FindCircleCenterWithRadiusDK(ByVal N1 As PointF, ByVal N2 As PointF, ByVal N3 As PointF, ByVal radius As Double, ByRef center As PointF)
+        'TRUE FROM BISECTIONS
+        ' Calculate vectors
+        Dim v1 As PointF = New PointF(N2.X - N1.X, N2.Y - N1.Y)
+        Dim v2 As PointF = New PointF(N3.X - N2.X, N3.Y - N2.Y)
+
+        ' Normalize vectors
+        Dim v1Magnitude As Double = Math.Sqrt(v1.X * v1.X + v1.Y * v1.Y)
+        Dim v2Magnitude As Double = Math.Sqrt(v2.X * v2.X + v2.Y * v2.Y)
+        Dim v1Unit As PointF = New PointF(v1.X / CSng(v1Magnitude), v1.Y / CSng(v1Magnitude))
+        Dim v2Unit As PointF = New PointF(v2.X / CSng(v2Magnitude), v2.Y / CSng(v2Magnitude))
+
+        ' Calculate dot product
+        Dim dot As Double = v1Unit.X * v2Unit.X + v1Unit.Y * v2Unit.Y
+
+        ' Calculate angle between vectors in radians
+        Dim angle As Double = Math.Acos(dot)
+
+        ' Calculate rotated vectors
+        Dim a As Double
+        Dim a1 As Double
+        Dim v1_Perp As PointF
+        Dim v2_Perp As PointF
+
+        Dim x001 As Double = v1Unit.X
+        Dim y001 As Double = v1Unit.Y
+        Dim x002 As Double = 0.0#
+        Dim y002 As Double = 0.0#
+        Dim a_1 As Double = FindAnglefromX(x001, y001, x002, y002)
+        v1Unit.Y = y001
+        v1Unit.X = x001
+        a = a_1 + pigreco / 2
+
+        x001 = v2Unit.X
+        y001 = v2Unit.Y
+        x002 = 0.0#
+        y002 = 0.0#
+        a_1 = FindAnglefromX(x001, y001, x002, y002)
+        v2Unit.Y = y001
+        v2Unit.X = x001
+        a1 = a_1 + pigreco / 2
+
+        v1_Perp = New PointF(Math.Cos(a), Math.Sin(a))
+        v2_Perp = New PointF(Math.Cos(a1), Math.Sin(a1))
+        If v2Unit.Y = 0 Then
+            v2_Perp.X = 0
+            v2_Perp.Y = 1
+
+        End If
+
+        If v1Unit.Y = 0 Then
+            v1_Perp.X = 0
+            v1_Perp.Y = 1
+
+        End If
+        ' Find the cross product of v1Unit and v2Unit
+        Dim cross As Double = v1Unit.X * v2Unit.Y - v1Unit.Y * v2Unit.X
+
+        ' Check if the cross product is positive
+        If cross > 0 Then
+
+            ' Counterclockwise angle at N2 from ray N2-N3 to ray N2-N1, in [0, 2π); angleM1 is the
+            ' bisector direction.
+            Dim tot As Double = FindAngle_From3Points(N2, N3, N1)
+            Dim angleM1 As Double = FindAnglefromX(N2, N3) + (tot / 2)
+            ' This equals tot/2 or tot/2 - 2π, and Math.Tan has period π, so distanceG is
+            ' radius/tan(tot/2): the tangent length from N2 along the first segment.
+            Dim angleN2N3 As Double = FindAnglefromX(N2, N1) - angleM1
+
+
+            Dim distanceG As Double = radius / Math.Tan(angleN2N3)
+
+            ' Declare G
+            Dim G As New PointF
+
+            ' Calculate G's X and Y coordinates
+            Dim angleN2N1 As Double = FindAnglefromX(N2, N1)
+            ' G lies on the ray from N2 toward N1, distanceG away from N2.
+            G.X = N2.X + (Math.Cos(angleN2N1) * distanceG)
+            G.Y = N2.Y + (Math.Sin(angleN2N1) * distanceG)
+
+            ' Calculate center's X and Y coordinates
+            center.X = G.X + (radius * Math.Cos(a))
+            center.Y = G.Y + (radius * Math.Sin(a))
+
+        Else
+
+
+            Dim tot As Double = FindAngle_From3Points(N2, N3, N1)
+            Dim angleM1 As Double = FindAnglefromX(N2, N3) + (tot / 2)
+            Dim angleN2N3 As Double = FindAnglefromX(N2, N1) - angleM1
+
+
+            Dim distanceG As Double = radius / Math.Tan(angleN2N3)
+
+            ' Declare G
+            Dim G As New PointF
+
+            ' Calculate G's X and Y coordinates
+            Dim angleN2N1 As Double = FindAnglefromX(N2, N1)
+            G.X = N2.X + (Math.Cos(angleN2N1) * distanceG)
+            G.Y = N2.Y + (Math.Sin(angleN2N1) * distanceG)
+
+            ' Calculate center's X and Y coordinates
+            center.X = G.X - (radius * Math.Cos(a))
+            center.Y = G.Y - (radius * Math.Sin(a))
+        End If
+
+
+    End Sub
+
+    ''' <summary>
+    ''' Intersection of segment (x1,y1)-(x2,y2) with the circle centred at (xc,yc), radius rc. Only
+    ''' one point is returned; when several candidates qualify, the last one tested overwrites the
+    ''' earlier. ang is the angle of the hit point seen from the centre: π at the leftmost point, 0
+    ''' at the rightmost. Tangency is tested with exact equality.
+    ''' </summary>
+    Function Circle_InterLine(ByRef x1 As Double, ByVal y1 As Double, ByRef x2 As Double, ByRef y2 As Double, ByRef xc As Double, ByRef yc As Double, ByRef rc As Double, ByRef xi As Double, ByRef yi As Double, ByRef ang As Double) As Boolean
+        Dim val1, val2, m, a1, a2, a3, a4, b1, b2, c1 As Double
+        Dim r As Boolean = False
+
+        ' Vertical segment: only the lower root yc - sqrt(rc² - (x1-xc)²) is tested.
+        If x2 = x1 Then
+            'tangente a sinistra
+            val1 = xc - rc
+            If val1 = x1 Then
+                'controllo se xc compreso fra y1 y2
+                If y1 < y2 Then
+                    If y1 <= yc And yc <= y2 Then
+                        yi = yc
+                        ang = pigreco
+                        r = True
+                    End If
+                Else
+                    If y2 <= yc And yc <= y1 Then
+                        yi = yc
+                        ang = pigreco
+                        r = True
+                    End If
+                End If
+            End If
+            If val1 < x1 Then
+                val2 = yc - Math.Sqrt(rc ^ 2 - (x1 - xc) ^ 2)
+
+                If val2 <= Math.Max(y1, y2) And val2 >= Math.Min(y1, y2) Then
+
+                    yi = val2 : xi = x1
+                    r = True
+                End If
+            End If
+
+            'tangente a destra
+            val1 = xc + rc
+            If val1 = x1 Then
+                'controllo se xc compreso fra y1 y2
+                If y1 < y2 Then
+                    If y1 <= yc And yc <= y2 Then
+                        yi = yc
+                        ang = 0.0#
+                        r = True
+                    End If
+                Else
+                    If y2 <= yc And yc <= y1 Then
+                        yi = yc
+                        ang = 0.0#
+                        r = True
+                    End If
+                End If
+            End If
+            If val1 > x1 Then
+                val2 = yc - Math.Sqrt(rc ^ 2 - (x1 - xc) ^ 2)
+
+                If val2 <= Math.Max(y1, y2) And val2 >= Math.Min(y1, y2) Then
+
+                    yi = val2 : xi = x1
+                    r = True
+                End If
+            End If
+            Return r
+        End If
+        Try
+            m = (y2 - y1) / (x2 - x1)
+        Catch ex As Exception
+
+        End Try
+        '-----------------------tangente orizzontale------------------------
+        If m = 0.0# And y1 = yc Then
+            If x1 < x2 Then
+                'tangente a sinistra
+                val1 = xc - rc
+                If x1 <= val1 And val1 <= x2 Then
+                    xi = val1
+                    yi = yc
+                    r = True
+                    ang = pigreco
+                End If
+                'tangente a destra
+                val1 = xc + rc
+                If x1 <= val1 And val1 <= x2 Then
+                    xi = val1
+                    yi = yc
+                    r = True
+                    ang = 0.0#
+                End If
+            Else
+                'tangente a sinistra
+                val1 = xc - rc
+                If x2 <= val1 And val1 <= x1 Then
+                    xi = val1
+                    yi = yc
+                    r = True
+                    ang = pigreco
+                End If
+                'tangente a destra
+                val1 = xc + rc
+                If x2 <= val1 And val1 <= x1 Then
+                    xi = val1
+                    yi = yc
+                    r = True
+                    ang = 0.0#
+                End If
+            End If
+
+        End If
+
+        If r = True Then Return r
+        '-----------------------------------------------------------------------------
+        '-----------casi generali tangente non orizzontale------------
+        '-----------------------------------------------------------------------------
+        '(y-yi)=m(x-xi)
+        a1 = 1 + m ^ 2
+        c1 = y1 - m * x1 - yc
+        b2 = c1 ^ 2 + xc ^ 2 - rc ^ 2
+        b1 = 2 * m * c1 - 2 * xc
+        Dim s As Boolean
+        Dim x01, x02 As Double
+        s = Solve_Quadratic(x01, x02, a1, b1, b2)
+        If s = True Then
+            If x1 <= x2 Then
+                If x1 <= x01 And x01 <= x2 Then
+                    xi = x01
+                    r = True
+                End If
+                ' If both roots lie on the segment, x02 is kept.
+                If x1 <= x02 And x02 <= x2 Then
+                    xi = x02
+                    r = True
+                End If
+            Else
+                If x2 <= x01 And x01 <= x1 Then
+                    xi = x01
+                    r = True
+                End If
+                If x2 <= x02 And x02 <= x1 Then
+                    xi = x02
+                    r = True
+                End If
+
+            End If
+
+            If r = True Then
+                ' yi comes from the segment's own line, so it lies on the segment whenever xi
+                ' does.
+                yi = m * (xi - x1) + y1
+                ang = FindAnglefromX(xi, yi, xc, yc)
+            End If
+
+        End If
+
+        Return r
+    End Function
+
+    ''' <summary>
+    ''' Angle in radians, counterclockwise from +X, of point (x1,y1) seen from (x0,y0), in [0, 2π).
+    ''' Coincident points return 3π/2. Example: (-1,-1) from (0,0): Atan(1) = π/4, third quadrant,
+    ''' result 5π/4.
+    ''' </summary>
+    Function FindAnglefromX(ByRef x1 As Double, ByRef y1 As Double, ByRef x0 As Double, ByRef y0 As Double) As Double
+        Dim a As Double
+        a = 0.0#
+        If y1 = y0 Then
+            If x1 < x0 Then
+                a = pigreco
+                Return a
+            ElseIf x1 > x0 Then
+                a = 0.0#
+                Return a
+            End If
+
+        End If
+        If x1 = x0 Then
+            If y1 > y0 Then
+                a = pigreco / 2
+            Else
+                a = 3 * pigreco / 2
+
+            End If
+        Else
+            ' Atan of the absolute ratio gives the reference angle in [0, π/2]; the branches below
+            ' move it into the right quadrant.
+            a = Math.Atan(Math.Abs((y1 - y0)) / Math.Abs((x1 - x0)))
+            If x1 < x0 And y1 < y0 Then
+                a += pigreco
+            ElseIf x1 > x0 And y1 < y0 Then
+                a = 2 * pigreco - a
+            ElseIf x1 > x0 And y1 > y0 Then
+            ElseIf x1 < x0 And y1 > y0 Then
+                a = pigreco - a
+            End If
+        End If
+        Return a
+
+    End Function
+    ''' <summary>
+    ''' Overloads taking (N1, N2) return the direction of N2 as seen from N1, so N2 goes first in
+    ''' the inner call.
+    ''' </summary>
+    Function FindAnglefromX(ByRef N1 As MOD_NodeClass.NODE, ByRef N2 As MOD_NodeClass.NODE) As Double
+        Return FindAnglefromX(N2.X, N2.Y, N1.X, N1.Y)
+    End Function
+
+    Function FindAnglefromX(ByRef N1 As PointF, ByRef N2 As PointF) As Double
+        Dim x01, x02, y01, y02, tot As Double
+        x01 = N2.X
+        y01 = N2.Y
+        x02 = N1.X
+        y02 = N1.Y
+        tot = FindAnglefromX(x01, y01, x02, y02)
+        N1.Y = y02
+        N1.X = x02
+        N2.Y = y01
+        N2.X = x01
+        Return tot
+    End Function
+
+    Function FindAnglefromX(ByRef N1 As Node3D, ByRef N2 As Node3D) As Double
+        Return FindAnglefromX(N2.X, N2.Y, N1.X, N1.Y)
+    End Function
+
+    Function FindAnglefromX(ByRef N1 As Node3D, ByRef N2 As MOD_NodeClass.NODE) As Double
+        Return FindAnglefromX(N2.X, N2.Y, N1.X, N1.Y)
+    End Function
+
+    ''' <summary>
+    ''' Same in the X–Z plane, with Z in the role of Y.
+    ''' </summary>
+    Function FindAngleFromXZ(ByRef N1 As MOD_NodeClass.NODE, ByRef N2 As MOD_NodeClass.NODE) As Double
+        Return FindAnglefromX(N2.X, N2.Z, N1.X, N1.Z)
+    End Function
+
+    Function FindAngleFromXZ(ByRef N1 As Node3D, ByRef N2 As Node3D) As Double
+        Return FindAnglefromX(N2.X, N2.Z, N1.X, N1.Z)
+    End Function
+    Function FindAngle_From3Points(ByRef nC As MOD_NodeClass.NODE, ByRef N1 As MOD_NodeClass.NODE, ByRef N2 As MOD_NodeClass.NODE) As Double
+
+        Return FindAngle_From3Points(nC.X, nC.Y, N1.X, N1.Y, N2.X, N2.Y)
+
+    End Function
+    Function FindAngle_From3Points(ByRef nC As Node3D, ByRef N1 As Node3D, ByRef N2 As Node3D) As Double
+
+        Return FindAngle_From3Points(nC.X, nC.Y, N1.X, N1.Y, N2.X, N2.Y)
+
+    End Function
+    Function FindAngle_From3Points(ByRef nC As PointF, ByRef N1 As PointF, ByRef N2 As PointF) As Double
+
+        Dim x1, y1, x2, y2, x3, y3 As Double
+        x1 = nC.X
+        y1 = nC.Y
+
+        x2 = N1.X
+        y2 = N1.Y
+
+        x3 = N2.X
+        y3 = N2.Y
+
+        Dim a As Double = FindAngle_From3Points(x1, y1, x2, y2, x3, y3)
+
+        N2.Y = y3
+        N2.X = x3
+
+        N1.Y = y2
+        N1.X = x2
+
+        nC.Y = y1
+        nC.X = x1
+
+        Return a
+
+    End Function
+    Function FindAnglefromX(ByRef N1 As DPoint, ByRef N2 As DPoint) As Double
+        Return FindAnglefromX(N2.X, N2.Y, N1.X, N1.Y)
+    End Function
+
+    Function FindAnglefromX(ByRef N1 As sNodeCl, ByRef N2 As sNodeCl) As Double
+        Return FindAnglefromX(N2.x, N2.y, N1.x, N1.y)
+    End Function
+
+
+    Function FindAngle_From3Points(ByRef nC As DPoint, ByRef N1 As DPoint, ByRef N2 As DPoint) As Double
+
+        Return FindAngle_From3Points(nC.X, nC.Y, N1.X, N1.Y, N2.X, N2.Y)
+
+    End Function
+
+
+    ''' <summary>
+    ''' Counterclockwise angle at (xC,yC) from the ray to point 1 to the ray to point 2, in [0, 2π).
+    ''' Example: point 1 at 3π/2 and point 2 at 0 gives 0 + 2π - 3π/2 = π/2; the reverse order gives
+    ''' 3π/2.
+    ''' </summary>
+    Function FindAngle_From3Points(ByRef xC As Double, ByRef yC As Double, ByRef X1 As Double, ByRef Y1 As Double, ByRef X2 As Double, ByRef Y2 As Double) As Double
+        'FIND ANGLE
+        Dim tot1, tot2 As Double
+        Try
+            tot1 = FindAnglefromX(X1, Y1, xC, yC)
+            tot2 = FindAnglefromX(X2, Y2, xC, yC)
+
+            If tot2 < tot1 Then tot2 += pigreco * 2
+
+        Catch ex As Exception
+            tot2 = 0.0#
+            tot1 = 0.0#
+        End Try
+
+        Return tot2 - tot1
+
+    End Function
+
+End Module
+End Namespace
