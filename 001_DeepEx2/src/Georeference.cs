@@ -34,8 +34,9 @@ namespace DeepEx2
             else
             {
                 // Converts an angle from X to an azimuth-style turn: an angle of 90 gives 0
-                // degrees, so no rotation.
-                lcoordsZeroedRotatedToWorld = sVector3.RotateDeg2D(lcoordsZeroed, 90.0 - this.Rotation);
+                // degrees, so no rotation. Mended: that azimuth (90 - Rotation) is negated like
+                // the one above, else an angle from X turned the site the wrong way round.
+                lcoordsZeroedRotatedToWorld = sVector3.RotateDeg2D(lcoordsZeroed, this.Rotation - 90.0);
             }
 
             sVector3 worldCoords = this.Position + lcoordsZeroedRotatedToWorld;
@@ -54,7 +55,8 @@ namespace DeepEx2
             }
             else
             {
-                worldCoordsZeroedRotatedToLocal = sVector3.RotateDeg2D(worldCoordsZeroed, this.Rotation - 90.0);
+                // Mended with the line above: the inverse turn.
+                worldCoordsZeroedRotatedToLocal = sVector3.RotateDeg2D(worldCoordsZeroed, 90.0 - this.Rotation);
             }
             sVector3 localCoords = worldCoordsZeroedRotatedToLocal + this.Origin;
             return localCoords;

@@ -35,7 +35,7 @@ namespace ValriLix.Projections
         }
 
         /// <summary>
-        /// Zones 1..9 are not zero-padded, so zone 5 north gives "3265" rather than "32605".
+        /// The zone is zero-padded to two digits, so zone 5 north gives "32605".
         /// </summary>
         public static string GetUtmEPSGcode(double Lat, double Lng)
         {
@@ -44,9 +44,9 @@ namespace ValriLix.Projections
             // EPSG codes are 326zz for northern UTM zones and 327zz for southern; the equator
             // counts as north.
             if (Lat >= 0.0)	//Is this position in the northern hemisphere?
-                return "326" + utmZone.ToString();//otherwise it's southern
+                return "326" + utmZone.ToString("00");//otherwise it's southern
             else
-                return "327" + utmZone.ToString();
+                return "327" + utmZone.ToString("00");
         }
     }
 }

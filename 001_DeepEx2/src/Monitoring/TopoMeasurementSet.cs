@@ -109,8 +109,7 @@ namespace DeepEx2.Monitoring
         }
         
         /// <summary>
-        /// GetLastEventBeforeTime can return the first event after endTime, so the result may lie
-        /// past endTime.
+        /// The last dated reading at or before endTime, or null when there is none.
         /// </summary>
         public sMonitoringPoint GetLastMeasurementBeforeTime(DateTime endTime)
         {

@@ -56,9 +56,8 @@ namespace DeepEx2.TimeEvents
         }
 
         /// <summary>
-        /// Depends on sorted order. It returns at the first event later than endTime, so that later
-        /// event is returned instead of the last earlier one. With no events at all, it returns
-        /// null.
+        /// Depends on sorted order: it stops at the first event later than endTime. With no event
+        /// at or before endTime, it returns null.
         /// </summary>
         public ConstructionTimeEvent GetLastEventBeforeTime(DateTime endTime, Boolean onlyActive)
         {
@@ -81,7 +80,8 @@ namespace DeepEx2.TimeEvents
                 }
                 else
                 {
-                    return eff;
+                    // Mended: returned eff, the first event after endTime, not the last one before.
+                    return lastEvnt;
                 }
             }
 

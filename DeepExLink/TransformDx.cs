@@ -1,0 +1,10 @@
+namespace DeepExLink
+{
+    /// <summary>
+    /// Placement of a model object; a new transform leaves the object where it is.
+    /// </summary>
+    public class TransformDx
+    {
+        public Vertex Position = Vertex.Zero();
+    }
+}

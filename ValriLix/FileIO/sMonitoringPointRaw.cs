@@ -1,0 +1,15 @@
+namespace ValriLix.FileIO
+{
+    /// <summary>
+    /// One survey reading as it comes from a monitoring file: coordinates, point name, the
+    /// measurement set (monitored location) it belongs to and its timestamp as text.
+    /// </summary>
+    public class sMonitoringPointRaw : sVector3
+    {
+        public string Name;
+        public string MeasurementSet;
+        public string TimeStamp;
+
+        public sMonitoringPointRaw() : base() { }
+    }
+}

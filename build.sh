@@ -1,0 +1,34 @@
+#!/usr/bin/env bash
+# Builds every part and runs every test under Mono (net48). Ends with one line: "N passed, N failed".
+# Parts in STRICT must build and pass; parts in APART do not compile yet: their error count is
+# printed and the run goes on.
+set -uo pipefail
+cd "$(dirname "$0")"
+export MONO_IOMAP=all
+STRICT_TESTS=(
+  001_DeepEx2/tests/DeepEx2.Tests.csproj
+  004_ValriLixProjections/tests/ValriLix.Projections.Tests.csproj
+)
+APART=(
+  002_FEMengine/src/FEMengine.vbproj
+  003_DEEPEX2014/src/App.vbproj
+)
+VBDIAG=../shared/vbdiag/vbdiag
+status=0; passed=0; failed=0
+for p in "${APART[@]}"; do
+  echo "== not yet in the strict build: $p"
+  "$VBDIAG" "$p" 2>/dev/null | tail -n 1
+done
+for t in "${STRICT_TESTS[@]}"; do
+  echo "== build and test: $t"
+  log=$(mktemp)
+  xvfb-run -a dotnet test "$t" -nologo 2>&1 | tee "$log"
+  rc=${PIPESTATUS[0]}
+  line=$(grep -E '^(Passed|Failed)!' "$log" | tail -n 1)
+  p=$(sed -nE 's/.*Passed: *([0-9]+).*/\1/p' <<<"$line"); f=$(sed -nE 's/.*Failed: *([0-9]+).*/\1/p' <<<"$line")
+  passed=$((passed + ${p:-0})); failed=$((failed + ${f:-0}))
+  if [ "$rc" -ne 0 ] || [ -z "$line" ]; then status=1; [ -z "$line" ] && failed=$((failed + 1)); fi
+  rm -f "$log"
+done
+echo "$passed passed, $failed failed"
+exit $status
