@@ -8,9 +8,9 @@ export MONO_IOMAP=all
 STRICT_TESTS=(
   001_DeepEx2/tests/DeepEx2.Tests.csproj
   004_ValriLixProjections/tests/ValriLix.Projections.Tests.csproj
+  002_FEMengine/tests/FEMengine.Tests.vbproj
 )
 APART=(
-  002_FEMengine/src/FEMengine.vbproj
   003_DEEPEX2014/src/App.vbproj
 )
 VBDIAG=../shared/vbdiag/vbdiag

@@ -53,11 +53,11 @@ Public Class AutoSoiltest
                                              2 * Math.PI * CDbl(lines(5)) / 360, 2 * Math.PI * CDbl(lines(6)) / 360, 0)
                 End If
             ElseIf lines(0) = "HardeningOpt" Then
-                If lines(10) = "undrained" Then
-                    Mat = New hardeningSTEPBYSTEP(lines(1), lines(2), lines(3), lines(4), lines(5), lines(6), lines(7),
+                If lines(11) = "undrained" Then
+                    Mat = New hardeningOpt(lines(1), lines(2), lines(3), lines(4), lines(5), lines(6), lines(7),
                                                   2 * Math.PI * CDbl(lines(8)) / 360, 2 * Math.PI * CDbl(lines(9)) / 360, lines(10), lines(12))
                 Else
-                    Mat = New hardeningSTEPBYSTEP(lines(1), lines(2), lines(3), lines(4), lines(5), lines(6), lines(7),
+                    Mat = New hardeningOpt(lines(1), lines(2), lines(3), lines(4), lines(5), lines(6), lines(7),
                                                   2 * Math.PI * CDbl(lines(8)) / 360, 2 * Math.PI * CDbl(lines(9)) / 360, lines(10), 0)
                 End If
             ElseIf lines(0) = "ExponentialOpt" Then
@@ -99,11 +99,11 @@ Public Class AutoSoiltest
                 ' HardeningSmallOpt reads one more field, so its flag is at 13 and the
                 ' undrained value at 14.
                 If lines(13) = "undrained" Then
-                    Mat = New HardeningSmallStrainTest(lines(1), lines(2), lines(3), lines(4), lines(5), lines(6), lines(7),
-                                                       lines(8), lines(9), 2 * Math.PI * CDbl(lines(10)) / 360, 2 * Math.PI * CDbl(lines(11)) / 360, lines(12), lines(14))
+                    Mat = New SmoothsmallSoilHardening(lines(1), lines(2), lines(2), lines(3), lines(4), lines(5), lines(6), lines(7),
+                                                       lines(8), lines(9), 2 * Math.PI * CDbl(lines(10)) / 360, 2 * Math.PI * CDbl(lines(11)) / 360, lines(12), lines(14), 0, False)
                 Else
-                    Mat = New HardeningSmallStrainTest(lines(1), lines(2), lines(3), lines(4), lines(5), lines(6), lines(7),
-                                                       lines(8), lines(9), 2 * Math.PI * CDbl(lines(10)) / 360, 2 * Math.PI * CDbl(lines(11)) / 360, lines(12), 0)
+                    Mat = New SmoothsmallSoilHardening(lines(1), lines(2), lines(2), lines(3), lines(4), lines(5), lines(6), lines(7),
+                                                       lines(8), lines(9), 2 * Math.PI * CDbl(lines(10)) / 360, 2 * Math.PI * CDbl(lines(11)) / 360, lines(12), 0, 0, False)
                 End If
 
             End If

@@ -66,20 +66,20 @@ Partial Public Class FemSolver
                 ' Every tag except stage and the marker line writes to the last stage added. A
                 ' stage line must therefore come before them. Analysis tags overwrite each other,
                 ' so the last one in a stage wins.
-                FemStages(FemStages.Count - 1).AnalysisType = AnalysisProgramType.FailureFEM
+                FemStages(FemStages.Count - 1).AnalysisType = FemStage.Plastic
 
             ElseIf line(0) = "StrengthReduction" Then
-                FemStages(FemStages.Count - 1).AnalysisType = AnalysisProgramType.FOS
+                FemStages(FemStages.Count - 1).AnalysisType = FemStage.strengthReduction
 
             ElseIf line(0) = "Consolidation" Then
-                FemStages(FemStages.Count - 1).AnalysisType = AnalysisProgramType.Consolidation
+                FemStages(FemStages.Count - 1).AnalysisType = FemStage.consolidation
                 ' These fields take the raw strings and rely on implicit conversion. That
                 ' conversion, like CDbl, follows the current culture's decimal separator.
                 FemStages(FemStages.Count - 1).nsteps_cons = line(1)
                 FemStages(FemStages.Count - 1).dt_cons = line(2)
 
             ElseIf line(0) = "Dynamic" Then
-                FemStages(FemStages.Count - 1).AnalysisType = AnalysisProgramType.Dynamic
+                FemStages(FemStages.Count - 1).AnalysisType = FemStage.dynamic
                 FemStages(FemStages.Count - 1).nsteps_dyn = line(1)
                 FemStages(FemStages.Count - 1).dt_dyn = line(2)
 

@@ -283,7 +283,7 @@ Partial Public Class FemSolver
             If dofIndex <= Npwfree - 1 Then qExt(dofIndex) += FemStages(currentStage).imposeQnodesFlow(i).Q
         Next
         For i = 0 To elements.Count - 1
-            If elements(i).isElementOnFlow() Then
+            If elements(i).isElementOnFlow Then
                 For j = 0 To elements(i).NumNodes - 1
                     ' The lookup goes through the node's own nodeId, so the mapping is keyed by
                     ' that id rather than by the position in elements' node list.
@@ -355,7 +355,7 @@ Partial Public Class FemSolver
             Next
 
             For i = 0 To elements.Count - 1
-                If elements(i).isElementOnFlow() = True Then
+                If elements(i).isElementOnFlow = True Then
                     For j = 0 To elements(i).NumNodes - 1
                         dofIndex = MappingSchemeFlow(Nodes(elements(i).nodesId(j) - 1).nodeId - 1)
                         If dofIndex <= Npwfree - 1 Then qExt(dofIndex) = qExt(dofIndex) + elements(i).getQflow(j)
@@ -449,7 +449,7 @@ Partial Public Class FemSolver
     Public Sub updateKrel(ByRef H As Double())
         For i = 0 To elements.Count - 1
             If elements(i).isElementOn = True AndAlso elements(i).hasFlow = True Then
-                Dim n = elements(i).NumNodes()
+                Dim n = elements(i).NumNodes
                 Dim dofT(n - 1) As Integer
                 Dim headCoordinate As New List(Of Double)
                 Dim p As Double
@@ -475,7 +475,7 @@ Partial Public Class FemSolver
             ' Only active elements that carry flow receive pressures. H is read and never
             ' modified.
             If elements(i).isElementOn = True AndAlso elements(i).hasFlow = True Then
-                Dim n = elements(i).NumNodes()
+                Dim n = elements(i).NumNodes
                 Dim dofT(n - 1) As Integer
                 Dim pressureCoordinate As New List(Of Double)
                 Dim p As Double

@@ -49,8 +49,8 @@ Partial Public Class FemSolver
         Dim valueStorage(Npwfree - 1) As List(Of Double)
         Dim Rint(Npwfree - 1) As Double
 
-        Dim C As New SparseMatrix(Npwfree, NpwConstrained) ' vector of restrained dofs and define prescribed H values
-        Dim Ci As SparseMatrix
+        Dim C As New MathNet.Numerics.LinearAlgebra.Double.SparseMatrix(Npwfree, NpwConstrained) ' vector of restrained dofs and define prescribed H values
+        Dim Ci As MathNet.Numerics.LinearAlgebra.Double.SparseMatrix
         Dim res As Matrix(Of Double)
         Dim nZ As Integer
         For i = 0 To rowStorage.Length - 1
@@ -59,7 +59,7 @@ Partial Public Class FemSolver
         Next
 
         Dim k As Integer
-        For e = 0 To elements.Count - 1
+        For e As Integer = 0 To elements.Count - 1
             If (elements(e).hasFlow) Then
                 If elements(e).isElementOnFlow Then
                     Dim NumNodes As Integer = elements(e).NumNodes
@@ -166,7 +166,7 @@ Partial Public Class FemSolver
         Next
 
         ' Ho must not have more entries than NpwConstrained.
-        Ci = New SparseMatrix(NpwConstrained, 1) 'vector of restrained dofs and define prescribed H values
+        Ci = New MathNet.Numerics.LinearAlgebra.Double.SparseMatrix(NpwConstrained, 1) 'vector of restrained dofs and define prescribed H values
         For i = 0 To Ho.GetUpperBound(0)
             Ci(i, 0) = Ho(i)
         Next

@@ -61,7 +61,7 @@ Partial Public Class FemSolver
 
         ' loop over each element
         For e = 0 To elements.Count - 1 'assuming ne elements and no master or slave nodes.
-            If elements(e).isElementOn() Then
+            If elements(e).isElementOn Then
                 Dim dofse As Integer 'degrees of freedom for an element
                 Dim NumNe As Integer ' # nodes per element
                 Dim NDOFel As Integer ' number of degree of freedom per element
@@ -608,7 +608,7 @@ Partial Public Class FemSolver
 
         ' loop over each element
         For e = 0 To ne - 1 'assuming ne elements and no master or slave nodes.
-            If elements(e).isElementOn() Then
+            If elements(e).isElementOn Then
                 Dim dofse As Integer 'degrees of freedom for an element
                 Dim NumNe As Integer ' # nodes per element
                 Dim NDOFel As Integer ' number of degree of freedom per element
@@ -863,7 +863,7 @@ Partial Public Class FemSolver
 
         ' loop over each element
         For e = 0 To ne - 1 'assuming ne elements and no master or slave nodes.
-            If elements(e).isElementOn() Then
+            If elements(e).isElementOn Then
                 elements(e).update()
             End If
         Next e
@@ -896,7 +896,7 @@ Partial Public Class FemSolver
 
         ' loop over each element
         For e = 0 To ne - 1 'assuming ne elements and no master or slave nodes.
-            If elements(e).isElementOn() Then
+            If elements(e).isElementOn Then
                 Calc_Stiffness_ELe(elements(e))
             End If
         Next e
@@ -904,7 +904,7 @@ Partial Public Class FemSolver
         Parallel.ForEach(elements, AddressOf Calc_Stiffness_ELe)
 
         For e = 0 To ne - 1 'assuming ne elements and no master or slave nodes.
-            If elements(e).isElementOn() Then
+            If elements(e).isElementOn Then
                 Dim NDOFel As Integer = elements(e).NumDofs * elements(e).NumNodes
 
                 For i = 0 To NDOFel - 1
@@ -999,7 +999,7 @@ Partial Public Class FemSolver
 
     End Sub
 
-    Public Sub Calc_Stiffness_ELe(ByRef Element As Element)
+    Public Sub Calc_Stiffness_ELe(ByVal Element As Element)
         'assume all constraint / DoF structures have been computed.
         Dim NDOFel As Integer = Element.NumDofs * Element.NumNodes
 

@@ -297,13 +297,13 @@ Partial Public Class FemSolver
                     ' call, under the same culture rule as above.
                     materials.Add(New elasticOpt(values(1), values(2), values(3), values(5)))
                 Else
-                    materials.Add(New elasticOpt(values(1), values(2), values(3)))
+                    materials.Add(New elasticOpt(values(1), values(2), values(3), 0))
                 End If
             ElseIf values(0) = "VonMisesOpt" Then
                 If values(5) = "undrained" Then
                     materials.Add(New VonMisesOpt(values(1), values(2), values(3), values(4), values(6)))
                 Else
-                    materials.Add(New VonMisesOpt(values(1), values(2), values(3), values(4)))
+                    materials.Add(New VonMisesOpt(values(1), values(2), values(3), values(4), 0))
                 End If
 
             ElseIf values(0) = "DruckerPragerOpt" Then
@@ -312,25 +312,25 @@ Partial Public Class FemSolver
                     ' 0.524.
                     materials.Add(New DruckerPragerOpt(values(1), values(2), values(3), values(4), PI * CDbl(values(5)) / 180, PI * CDbl(values(6)) / 180, values(8), values(9), False))
                 Else
-                    materials.Add(New DruckerPragerOpt(values(1), values(2), values(3), values(4), PI * CDbl(values(5)) / 180, PI * CDbl(values(6)) / 180))
+                    materials.Add(New DruckerPragerOpt(values(1), values(2), values(3), values(4), PI * CDbl(values(5)) / 180, PI * CDbl(values(6)) / 180, 0, 0))
                 End If
             ElseIf values(0) = "MohrCoulombOpt" Then
                 If values(7) = "undrained" Then
                     materials.Add(New MohrCoulombOpt(values(1), values(2), values(3), values(4), PI * CDbl(values(5)) / 180, PI * CDbl(values(6)) / 180, values(8)))
                 Else
-                    materials.Add(New MohrCoulombOpt(values(1), values(2), values(3), values(4), PI * CDbl(values(5)) / 180, PI * CDbl(values(6)) / 180))
+                    materials.Add(New MohrCoulombOpt(values(1), values(2), values(3), values(4), PI * CDbl(values(5)) / 180, PI * CDbl(values(6)) / 180, 0))
                 End If
             ElseIf values(0) = "HardeningOpt" Then
                 If values(11) = "undrained" Then
-                    materials.Add(New hardeningSTEPBYSTEP(values(1), values(2), values(3), values(4), values(5), values(6), values(7), PI * CDbl(values(8)) / 180, PI * CDbl(values(9)) / 180, values(10), values(12)))
+                    materials.Add(New hardeningOpt(values(1), values(2), values(3), values(4), values(5), values(6), values(7), PI * CDbl(values(8)) / 180, PI * CDbl(values(9)) / 180, values(10), values(12)))
                 Else
-                    materials.Add(New hardeningSTEPBYSTEP(values(1), values(2), values(3), values(4), values(5), values(6), values(7), PI * CDbl(values(8)) / 180, PI * CDbl(values(9)) / 180, values(10)))
+                    materials.Add(New hardeningOpt(values(1), values(2), values(3), values(4), values(5), values(6), values(7), PI * CDbl(values(8)) / 180, PI * CDbl(values(9)) / 180, values(10), 0))
                 End If
             ElseIf values(0) = "HardeningDpOpt" Then
                 If values(11) = "undrained" Then
                     materials.Add(New DruckerPragerHardening(values(1), values(2), values(3), values(4), values(5), values(6), values(7), PI * CDbl(values(8)) / 180, PI * CDbl(values(9)) / 180, values(10), values(12)))
                 Else
-                    materials.Add(New DruckerPragerHardening(values(1), values(2), values(3), values(4), values(5), values(6), values(7), PI * CDbl(values(8)) / 180, PI * CDbl(values(9)) / 180, values(10)))
+                    materials.Add(New DruckerPragerHardening(values(1), values(2), values(3), values(4), values(5), values(6), values(7), PI * CDbl(values(8)) / 180, PI * CDbl(values(9)) / 180, values(10), 0))
                 End If
             ElseIf values(0) = "HardeningSmoothOpt" Then
                 If values(12) = "undrained" Then

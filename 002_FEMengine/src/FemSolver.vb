@@ -146,7 +146,7 @@ Partial Public Class FemSolver
 
     Public Sub addAnalysisUrl(analurl As String, outputurl As String)
         analysisUrl = analurl
-        outputUrl = outputurl
+        Me.outputUrl = outputurl
     End Sub
 
     ''' <summary>

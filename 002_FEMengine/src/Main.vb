@@ -269,7 +269,7 @@ Public Class Main
 
     Public Sub ExampleImposedStress_OC()
 
-        Dim soil1 As New SmoothSoilHardening(0, 30000, 30000, 90000, 0.55, 100, 0.2, 5, 25 * pi / 180)
+        Dim soil1 As New SmoothSoilHardening(0, 30000, 30000, 90000, 0.55, 100, 0.2, 5, 25 * pi / 180, 0, 0.9, 0, 0, False)
 
 
         soil1.imposeStressState3D({-164.3, -164.3, -328, 0, 0, 0})
@@ -311,13 +311,13 @@ Public Class Main
     Public Sub eigenTest()
 
 
-        Dim soil1 As New MohrCoulombOpt(ElasticParametersType:=0,
-                                        E:=40000,
-                                        V:=0.35,
-                                        G:=200000,
-                                        Phi:=30 * pi / 180,
-                                        Psi:=30 * pi / 180,
-                                        Kprime:=0)
+        Dim soil1 As New MohrCoulombOpt(0,
+                                        40000,
+                                        0.35,
+                                        200000,
+                                        30 * pi / 180,
+                                        30 * pi / 180,
+                                        0)
 
         ' VB bounds are upper bounds, so s has 2 entries and ev is 4 by 2.
         Dim s(1) As Double, ev(3, 1) As Double
@@ -344,62 +344,62 @@ Public Class Main
 
     Public Sub literatureSoilTests()
 
-        Dim soil As New MohrCoulombOpt(ElasticParametersType:=0,
-                                       E:=20000,
-                                       V:=0.35,
-                                       G:=10,
-                                       Phi:=30 * pi / 180,
-                                       Psi:=10 * pi / 180, Kprime:=0)
+        Dim soil As New MohrCoulombOpt(0,
+                                       20000,
+                                       0.35,
+                                       10,
+                                       30 * pi / 180,
+                                       10 * pi / 180, 0)
 
 
         Dim t As New SoilTest(soil, -100)
 
         t.RunPushover(0.001, 60, -0.0001)
 
-        Dim soil2 As New hardeningOpt(ElasticParametersType:=0,
-                                      E:=20000,
-                                      G:=60000,
-                                      V:=0.65,
-                                      sigma_o:=100,
-                                      k:=0.2,
-                                      c:=0.0,
-                                      Phi:=34 * pi / 180,
-                                      Psi:=0 * pi / 180, Kprime:=0)
+        Dim soil2 As New hardeningOpt(0,
+                                      20000,
+                                      60000,
+                                      0.65,
+                                      100,
+                                      0.2,
+                                      0.0,
+                                      34 * pi / 180,
+                                      0 * pi / 180, 0)
         Dim t2 As New SoilTest(soil2, -300)
         t2.RunPushover(0.0015, 100, -0.0001)
 
-        Dim soil3 As New hardeningSTEPBYSTEP(ElasticParametersType:=0,
-                                             E:=30000,
-                                             G:=90000,
-                                             V:=0.55,
-                                             sigma_o:=100,
-                                             k:=0.25,
-                                             c:=0.0,
-                                             Phi:=42 * pi / 180, Psi:=16 * pi / 180, Kprime:=0.9)
+        Dim soil3 As New hardeningOpt(0,
+                                             30000,
+                                             90000,
+                                             0.55,
+                                             100,
+                                             0.25,
+                                             0.0,
+                                             42 * pi / 180, 16 * pi / 180, 0.9)
 
         Dim s3 As New SoilTest(soil3, -100)
 
         s3.RunPushover(0.0001, 1000, -0.0001)
         Dim soil4 As New hardeningSmallStrain(0, 30000,
                                               90000,
-                                              Go:=108000,
-                                              Gex:=0.0002,
+                                              108000,
+                                              0.0002,
                                               0.55, 100,
-                                              k:=0.25,
-                                              c:=0.0,
-                                              Phi:=42 * pi / 180, Psi:=16 * pi / 180, Kprime:=0)
+                                              0.25,
+                                              0.0,
+                                              42 * pi / 180, 16 * pi / 180, 0)
 
         Dim s4 As New SoilTest(soil4, -100)
         s4.RunPushover(0.0001, 1000, -0.0001)
 
-        Dim oed As New SoilTest(New hardeningSTEPBYSTEP(ElasticParametersType:=0,
-                                                        E:=30000,
-                                                        G:=90000,
-                                                        V:=0.55,
-                                                        sigma_o:=100,
-                                                        k:=0.25,
-                                                        c:=0.0,
-                                                        Phi:=42 * pi / 180, Psi:=16 * pi / 180, Kprime:=0.9), -100)
+        Dim oed As New SoilTest(New hardeningOpt(0,
+                                                        30000,
+                                                        90000,
+                                                        0.55,
+                                                        100,
+                                                        0.25,
+                                                        0.0,
+                                                        42 * pi / 180, 16 * pi / 180, 0.9), -100)
 
         Dim oedvals As New List(Of Double)
         ' The oedometer path has 80 values. It loads to 0.004750517 in 30 steps, unloads to
@@ -425,14 +425,14 @@ Public Class Main
 
         oed.RunOedometryTest(oedvals)
 
-        Dim soil5 As New HoekBrown(ElasticParametersType:=0,
-                                   E:=26711.2,
-                                   V:=0.3,
-                                   mb:=0.5,
-                                   s:=0.1,
-                                   UCS:=4.715,
-                                   sigmaci:=25,
-                                   Phi:=10 * pi / 180, Kprime:=0)
+        Dim soil5 As New HoekBrown(0,
+                                   26711.2,
+                                   0.3,
+                                   0.5,
+                                   0.1,
+                                   4.715,
+                                   25,
+                                   10 * pi / 180, 0)
 
         Dim s5 As New SoilTest(soil5, -2)
 

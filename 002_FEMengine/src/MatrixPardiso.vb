@@ -37,14 +37,15 @@ Public Class MatrixPardiso
         End If
         FactorizationComplete = True
     End Sub
-    Sub Solve(ByRef b() As Double, ByRef x() As Double)
+    Function Solve(ByRef b() As Double, ByRef x() As Double) As Integer
         ' This is the phase 1 call on the same ptSafe, so FactorizationAndSolve has to run first
         ' on this instance.
         Dim error_code As Integer = pardiSolvers.PardiSolveSymm(b, x, a, ia, ja, ptSafe, N, 1)
         If error_code <> 0 Then
             MsgBox("MKL Pardiso linear solver error Ax=b :" & error_code)
         End If
-    End Sub
+        Return error_code
+    End Function
     Sub ReleaseMemory(ByRef b() As Double, ByRef x() As Double)
         Dim error_code As Integer = pardiSolvers.PardiSolveSymm(b, x, a, ia, ja, ptSafe, N, 2)
         If error_code <> 0 Then

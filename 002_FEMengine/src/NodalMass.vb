@@ -4,7 +4,7 @@ Public Class NodalMass
     ''' <summary>
     ''' Mass keeps the caller's array, not a copy.
     ''' </summary>
-    Public Sub New(NodeId As Integer, Mass() As Double)
+    Public Sub New(NodeId As Integer, ParamArray Mass() As Double)
         Me.nodeId = NodeId
         Me.Mass = Mass
     End Sub

@@ -7,7 +7,7 @@ Public Class NodeLoadDyna
     ''' <summary>
     ''' S keeps the caller's Stress array, not a copy.
     ''' </summary>
-    Public Sub New(NodeId As Integer, timehistid As Integer, Stress() As Double)
+    Public Sub New(NodeId As Integer, timehistid As Integer, ParamArray Stress() As Double)
         Me.nodeId = NodeId
         Me.TimeHistId = timehistid
         Me.S = Stress

@@ -90,7 +90,7 @@ Public Class SoilTest
 
         Next
     End Sub
-    Sub RunPushover(ByVal deA, ByVal N, ByVal deAur, ByVal Nur)
+    Sub RunPushover(ByVal deA, ByVal N, Optional ByVal deAur = 0, Optional ByVal Nur = 0)
         'First calculate the stress state at rest
         Dim SresState(2) As Double
         SresState(0) = Pradial

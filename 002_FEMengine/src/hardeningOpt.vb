@@ -149,6 +149,10 @@ Public Class hardeningOpt
     ''' phi and psi are in radians, and v must stay below 0.5 or K becomes infinite or negative.
     ''' Parameters are Object and are converted on assignment.
     ''' </summary>
+    Public Sub New(ByVal MATid As Object, ByVal E50ref As Object, ByVal Eurref As Object, ByVal m As Object, ByVal sref As Object, ByVal vur As Object, ByVal co As Object, ByVal phi As Object, ByVal psi As Object, ByVal Rf As Object, ByVal Kw As Object)
+        Me.New(MATid, E50ref, Eurref, m, sref, vur, co, phi, psi, Kw)
+        Me.Rf = Rf
+    End Sub
     Public Sub New(ByVal MATid As Object, ByVal E50ref As Object, ByVal Eurref As Object, ByVal m As Object, ByVal sref As Object, ByVal vur As Object, ByVal co As Object, ByVal phi As Object, ByVal psi As Object, ByVal Kw As Object)
         Me.Kw = Kw
         Me.MATid = MATid
@@ -1667,7 +1671,7 @@ finish:
     ''' changeMaterialsStrength, and fsCurrent restarts at 1. Stress, strain and gp are not copied.
     ''' </summary>
     Public Function CopyMat()
-        Dim a As Object = New hardeningOpt(MATid, E50ref, Eurref, m, sigmaref, v, co, phi, psi, Kw)
+        Dim a As Object = New hardeningOpt(MATid, E50ref, Eurref, m, sigmaref, v, co, phi, psi, Rf, Kw)
         Return a
     End Function
     ''' <summary>

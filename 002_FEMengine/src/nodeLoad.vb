@@ -5,7 +5,7 @@ Public Class NodeLoad
     ''' Parameters are untyped, so Stress must hold a Double array or the assignment fails at
     ''' run time.
     ''' </summary>
-    Public Sub New(ByVal NodeId, ByVal Stress)
+    Public Sub New(ByVal NodeId As Object, ByVal ParamArray Stress() As Double)
         Me.nodeId = NodeId
         Me.S = Stress
     End Sub
