@@ -9,6 +9,7 @@ STRICT_TESTS=(
   001_DeepEx2/tests/DeepEx2.Tests.csproj
   004_ValriLixProjections/tests/ValriLix.Projections.Tests.csproj
   002_FEMengine/tests/FEMengine.Tests.vbproj
+  libs.Tests/Libs.Tests.csproj
 )
 APART=(
   003_DEEPEX2014/src/App.vbproj
@@ -17,7 +18,9 @@ VBDIAG=../shared/vbdiag/vbdiag
 status=0; passed=0; failed=0
 for p in "${APART[@]}"; do
   echo "== not yet in the strict build: $p"
-  "$VBDIAG" "$p" 2>/dev/null | tail -n 1
+  # vbdiag skips compiling, so the projects that it references are built first
+  dotnet msbuild "$p" -restore -t:ResolveProjectReferences -nologo -v q >/dev/null 2>&1 || echo "(a referenced project failed to build)"
+  BuildProjectReferences=false "$VBDIAG" "$p" 2>/dev/null | tail -n 1
 done
 for t in "${STRICT_TESTS[@]}"; do
   echo "== build and test: $t"

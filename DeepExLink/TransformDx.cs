@@ -6,5 +6,7 @@ namespace DeepExLink
     public class TransformDx
     {
         public Vertex Position = Vertex.Zero();
+        /// <summary>Degrees: x is the azimuth (clockwise from north), z the tilt.</summary>
+        public Vertex Rotation = Vertex.Zero();
     }
 }

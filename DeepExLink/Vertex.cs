@@ -20,6 +20,11 @@ namespace DeepExLink
             this.z = z;
         }
 
+        public Vertex Clone()
+        {
+            return new Vertex(this.x, this.y, this.z);
+        }
+
         public static Vertex Zero()
         {
             return new Vertex(0.0, 0.0, 0.0);

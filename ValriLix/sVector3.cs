@@ -44,6 +44,14 @@ namespace ValriLix
             return new sVector3(v.x * c - v.y * s, v.x * s + v.y * c, v.z);
         }
 
+        public double DistanceToVector(sVector3 v)
+        {
+            double dx = v.x - this.x;
+            double dy = v.y - this.y;
+            double dz = v.z - this.z;
+            return Math.Sqrt(dx * dx + dy * dy + dz * dz);
+        }
+
         public static sVector3 operator +(sVector3 a, sVector3 b)
         {
             return new sVector3(a.x + b.x, a.y + b.y, a.z + b.z);

@@ -19,5 +19,13 @@ namespace ValriLix.Entities
         /// Takes the coordinates only; name and the other fields stay unset.
         /// </summary>
         public sTopoPoint(sVector3 v) : base(v) { }
+
+        /// <summary>
+        /// A copy with the same coordinates, name and other fields.
+        /// </summary>
+        public sTopoPoint GetClone()
+        {
+            return (sTopoPoint)this.MemberwiseClone();
+        }
     }
 }

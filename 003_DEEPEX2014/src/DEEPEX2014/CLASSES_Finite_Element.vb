@@ -2,7 +2,7 @@ Imports System.Xml
 
 
 Namespace DEEPEX2014
-Module MOD_PYZ_GroupFactors
+Public Module MOD_PYZ_GroupFactors
     Public Class PYgroupFactors
         Public PX As Double
         Public PY As Double

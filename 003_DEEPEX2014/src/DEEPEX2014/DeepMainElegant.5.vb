@@ -17,9 +17,9 @@ Partial Public Class DeepMainElegant
     Public AskMultiThread As Boolean = True
     Public DynVideoPause As Boolean = True
     Public ProgressBarBase As Integer = 0
-    Public gameClient2 As Tutorial.Client.GameClient = New Tutorial.Client.GameClient("clientSettings.json")
+    Public WithEvents gameClient2 As Tutorial.Client.GameClient = New Tutorial.Client.GameClient("clientSettings.json")
     Public status As Boolean = False
-    Public sliderTimer As System.Windows.Forms.Timer = New System.Windows.Forms.Timer
+    Public WithEvents sliderTimer As System.Windows.Forms.Timer = New System.Windows.Forms.Timer
 
     Public Sub New(ByVal MyFileToOpen As String)
 

@@ -9,7 +9,6 @@ Namespace DEEPEX2014
 Partial Public Class DeepMainElegant
     Inherits System.Windows.Forms.Form
 
-    Public WithEvents gameClient2 As Tutorial.Client.GameClient
 
     Public Sub Reconnect()
         ' Reassigning this WithEvents field moves any Handles-bound handlers to the new client.

@@ -37,7 +37,6 @@ Namespace DEEPEX2014
 Partial Public Class DeepMainElegant
     Inherits System.Windows.Forms.Form
 
-    Private WithEvents sliderTimer As System.Windows.Forms.Timer
 
     Private Sub BTN_INCL_Add_Click(sender As Object, e As EventArgs) Handles BTN_INCL_Add.Click
         Dim iDS As Integer = GetMyDSparent(Project3D.DesignSections, nDesignSection)

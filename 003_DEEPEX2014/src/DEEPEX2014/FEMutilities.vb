@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Class ExtrudedBuildingLoad
+Public Class ExtrudedBuildingLoad
     Public PointLoad As Boolean = False
     Public Onwall As Boolean = False
     Public active As Boolean = False
@@ -357,7 +357,7 @@ Public Class MeshFieldBox
     End Sub
 End Class
 
-Class postprocessingSectionFEM
+Public Class postprocessingSectionFEM
     Public myline As ModBorings.SurfaceLine
     Public Shared IsHidden As Boolean = False
 

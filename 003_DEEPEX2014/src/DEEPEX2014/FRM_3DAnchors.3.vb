@@ -10,7 +10,6 @@ Partial Public Class FRM_3DAnchors
     ''' Working copies of the anchors being edited. The caller's list is written only when the
     ''' dialog is confirmed, so a cancel leaves it as it was.
     ''' </summary>
-    Dim STR3D As New List(Of Anchor3D)
 
     ''' <summary>
     ''' Shows the dialog modally from inside the constructor. On confirm, the contents of A3 are

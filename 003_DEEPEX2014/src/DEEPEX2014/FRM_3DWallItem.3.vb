@@ -8,7 +8,6 @@ Partial Public Class FRM_3DWallItem
     Inherits Form
 
 
-    Private sw_PerimetersAlreadyUpdating As Boolean
 
 
     Private Sub UpdateItemsAndSection(ByRef seg As WallSegmentDx)
@@ -159,7 +158,7 @@ Partial Public Class FRM_3DWallItem
 
         ' The nodes produced by the split are drawn in blue after the terrain, labelled with their
         ' id and z.
-        Dim listPriv As List(Of sDtmVertexL) = dtmTarget.SplitByPolygon(DeepExToHololensConverter.GetVectorListFromPolyline(pline), False)
+        Dim listPriv As List(Of ValriLix.Dtm.sDtmVertexL) = dtmTarget.SplitByPolygon(DeepExToHololensConverter.GetVectorListFromPolyline(pline), False)
         drStatePlan.getProject.entities.addEntity(pline)
 
 
@@ -187,7 +186,7 @@ Partial Public Class FRM_3DWallItem
             hatch.drawBoundary = True
             drStatePlan.getProject.entities.addEntity(hatch)
 
-            Dim c As sDtmVertexL = tr.GetCentroid2D(srfTarget.Terrain.vertexList)
+            Dim c As ValriLix.Dtm.sDtmVertexL = tr.GetCentroid2D(srfTarget.Terrain.vertexList)
             Dim circle As New sCircleType(New sVertexType(c.x, c.y, 0), 0.2)
             drStatePlan.getProject.entities.addEntity(circle)
 
@@ -228,7 +227,7 @@ Partial Public Class FRM_3DWallItem
             ' Only wales whose z lies in [minElevation, maxElevation], both ends included, are
             ' drawn.
             If wale.Transform.Position.z >= minElevation And wale.Transform.Position.z <= maxElevation Then
-                Dim waleBlock As sEntitiesCollection = DxLinkWrapperClass.RenderDxf.Wales.RenderWaleBlock(dxW.internalProject, wale, fl_RenderLabels, renderFrames)
+                Dim waleBlock As classEntitiesCollection = DxLinkWrapperClass.RenderDxf.Wales.RenderWaleBlock(dxW.internalProject, wale, fl_RenderLabels, renderFrames)
                 ' The block definition is stored under the item's tag before a reference to that
                 ' tag is added. Each redraw replaces the definition with the same tag.
                 drStatePlan.getProject.updateBlockDefinition(wale.Tag, waleBlock)
@@ -239,7 +238,7 @@ Partial Public Class FRM_3DWallItem
 
         For Each sup In dxW.internalProject.CurrentModel.SupportsList
             If sup.Transform.Position.z >= minElevation And sup.Transform.Position.z <= maxElevation Then
-                Dim supportBlock As sEntitiesCollection = DxLinkWrapperClass.RenderDxf.Supports.RenderSupportBlock(dxW.internalProject, sup, fl_RenderLabels, fl_RenderDebugFrames)
+                Dim supportBlock As classEntitiesCollection = DxLinkWrapperClass.RenderDxf.Supports.RenderSupportBlock(dxW.internalProject, sup, fl_RenderLabels, fl_RenderDebugFrames)
                 drStatePlan.getProject.updateBlockDefinition(sup.Tag, supportBlock)
                 Dim supportRef As sBlockReference = DxLinkWrapperClass.RenderDxf.Supports.CreateSupportReference(sup, sup.Tag)
                 drStatePlan.getProject.entities.addBlockRef(supportRef)
@@ -279,7 +278,7 @@ Partial Public Class FRM_3DWallItem
                 ' filters by them.
                 foundSup = SupportDXstartPTetcIsFound(sup, seg, dxW, minElevation, maxElevation, insPnt, waleTRANSFunderSup, wlTAG, SupIsFoundBystartPT, False)
                 If foundSup Then
-                    Dim supportBlock As sEntitiesCollection = DxLinkWrapperClass.RenderDxf.Supports.RenderSupportBlockSide(dxW.internalProject, sup, fl_RenderLabels, fl_RenderDebugFrames, 0, waleTRANSFunderSup, SupIsFoundBystartPT)
+                    Dim supportBlock As classEntitiesCollection = DxLinkWrapperClass.RenderDxf.Supports.RenderSupportBlockSide(dxW.internalProject, sup, fl_RenderLabels, fl_RenderDebugFrames, 0, waleTRANSFunderSup, SupIsFoundBystartPT)
                     drStateSide.getProject.updateBlockDefinition(sup.Tag, supportBlock)
                     Dim supportRef As sBlockReference = DxLinkWrapperClass.RenderDxf.Supports.CreateSupportReferenceSide(sup, seg, insPnt, SupIsFoundBystartPT)
                     drStateSide.getProject.entities.addBlockRef(supportRef)
@@ -308,7 +307,7 @@ Partial Public Class FRM_3DWallItem
                     ListOfWalesDXonWallSegDX.Add(wale.Tag)
 
                     If OptionRenderWales = True Then
-                        Dim waleBlock As sEntitiesCollection = DxLinkWrapperClass.RenderDxf.Wales.RenderWaleBlockSide(dxW.internalProject, wale, fl_RenderLabels, 0, withinElev, rPlateCuts, seg.Transform.Position)
+                        Dim waleBlock As classEntitiesCollection = DxLinkWrapperClass.RenderDxf.Wales.RenderWaleBlockSide(dxW.internalProject, wale, fl_RenderLabels, 0, withinElev, rPlateCuts, seg.Transform.Position)
                         drStateSide.getProject.updateBlockDefinition(wale.Tag, waleBlock)
                         Dim waleRef As sBlockReference = DxLinkWrapperClass.RenderDxf.Wales.CreateWaleReferenceSide(wale, seg, insPnt, wale.Tag)
                         drStateSide.getProject.entities.addBlockRef(waleRef)
@@ -406,7 +405,7 @@ Partial Public Class FRM_3DWallItem
 
     Private Sub RenderFootings(ByRef dxW As DxLinkWrapperClass, renderFrames As Boolean)
         For Each fOOi In dxW.internalProject.CurrentModel.FootingsList
-            Dim fOOiBlock As sEntitiesCollection = DxLinkWrapperClass.RenderDxf.Footings.RenderFootingBlock(dxW.internalProject, fOOi, fl_RenderLabels, fl_RenderDebugFrames)
+            Dim fOOiBlock As classEntitiesCollection = DxLinkWrapperClass.RenderDxf.Footings.RenderFootingBlock(dxW.internalProject, fOOi, fl_RenderLabels, fl_RenderDebugFrames)
             drStatePlan.getProject.updateBlockDefinition(fOOi.Tag, fOOiBlock)
             Dim fOOiRef As sBlockReference = DxLinkWrapperClass.RenderDxf.Footings.CreateFootingReference(fOOi, fOOi.Tag)
             drStatePlan.getProject.entities.addBlockRef(fOOiRef)
@@ -418,7 +417,7 @@ Partial Public Class FRM_3DWallItem
 
     Private Sub RenderBuildings(ByRef dxW As DxLinkWrapperClass, renderFrames As Boolean)
         For Each bUILD In dxW.internalProject.CurrentModel.BuildingsList
-            Dim bUILDBlock As sEntitiesCollection = DxLinkWrapperClass.RenderDxf.Buildings.RenderBuildingBlock(dxW.internalProject, bUILD, fl_RenderLabels, fl_RenderDebugFrames)
+            Dim bUILDBlock As classEntitiesCollection = DxLinkWrapperClass.RenderDxf.Buildings.RenderBuildingBlock(dxW.internalProject, bUILD, fl_RenderLabels, fl_RenderDebugFrames)
             drStatePlan.getProject.updateBlockDefinition(bUILD.Tag, bUILDBlock)
             Dim bUILDRef As sBlockReference = DxLinkWrapperClass.RenderDxf.Buildings.CreateBuildingReference(bUILD, bUILD.Tag)
             drStatePlan.getProject.entities.addBlockRef(bUILDRef)
@@ -435,7 +434,7 @@ Partial Public Class FRM_3DWallItem
                 ' ParentTag must name a wale segment; its Dimension.x is passed to
                 ' RenderGraphBlock.
                 Dim waleParent As WaleSegmentDx = dxW.internalProject.CurrentModel.GetWaleSegmentByTag(grApH.ParentTag)
-                Dim wallGraphBlock As sEntitiesCollection = DxLinkWrapperClass.RenderDxf.Graphs.RenderGraphBlock(dxW.internalProject, grApH, waleParent.Dimension.x, fl_RenderLabels, fl_RenderDebugFrames)
+                Dim wallGraphBlock As classEntitiesCollection = DxLinkWrapperClass.RenderDxf.Graphs.RenderGraphBlock(dxW.internalProject, grApH, waleParent.Dimension.x, fl_RenderLabels, fl_RenderDebugFrames)
                 drStatePlan.getProject.updateBlockDefinition(grApH.Tag, wallGraphBlock)
                 Dim grapBlckRef As sBlockReference = DxLinkWrapperClass.RenderDxf.Graphs.CreateGraphBlockReference(grApH, grApH.Tag)
                 drStatePlan.getProject.entities.addBlockRef(grapBlckRef)

@@ -16,9 +16,6 @@ Partial Public Class FRM_3Dwizard
     ''' These working lists are created empty with each form instance, so a new wizard begins with
     ''' no perimeters or nodes.
     ''' </summary>
-    Private tempPERS As New List(Of Perimeter3D)
-    Private NodesTemp As New List(Of NODE)
-    Private NodesVarTemp As New List(Of NODE_VAR)
     Private PerimeterWasEditedB As Boolean = False
 
 
@@ -38,8 +35,6 @@ Partial Public Class FRM_3Dwizard
     ''' Both spacing lists also start empty for each instance and are public, so other code can read
     ''' or fill them.
     ''' </summary>
-    Public DX_SUP As New List(Of Double)
-    Public DY_SUP As New List(Of Double)
 
 End Class
 End Namespace

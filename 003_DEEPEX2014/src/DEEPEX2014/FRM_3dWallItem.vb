@@ -60,7 +60,6 @@ Partial Public Class FRM_3DWallItem
 
 
     ' ----------------------------------------------------------------------------------------------------------------- 3D wall items
-    Private sw_PerimetersAlreadyUpdating As Boolean
 
 
 

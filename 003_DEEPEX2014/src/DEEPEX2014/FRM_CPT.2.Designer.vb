@@ -71,5 +71,6 @@ Partial Class FRM_CPT
     Friend WithEvents TXT_WaterDepth As System.Windows.Forms.TextBox
     Friend WithEvents TXT_NofSamples As System.Windows.Forms.TextBox
 
+    Private components As System.ComponentModel.IContainer
 End Class
 End Namespace

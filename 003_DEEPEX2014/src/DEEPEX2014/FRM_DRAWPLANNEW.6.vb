@@ -25,9 +25,6 @@ Partial Public Class FRM_DrawPlanNew
 
     Private MyXcur As Double
     Private MyYcur As Double
-    Private SEL_N As Integer
-    Private SEL_i As Integer
-    Private Sel_j As Integer
 
     Private nSectionCur As Integer
     Private iStage As Integer

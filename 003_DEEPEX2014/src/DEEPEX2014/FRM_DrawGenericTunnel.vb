@@ -114,7 +114,6 @@ Partial Friend Class FRM_DrawGenericTunnel
     ''' </summary>
     Public Ortho As Boolean
     Public imagename As String
-    Public pointstringY As String
     Public numberinput As Boolean
     Private buttonend As Boolean
 

@@ -425,5 +425,15 @@ Partial Public Class FRM_DrawPlanNew
 
     Public Shared UpdateStagesNow As Boolean
 
+        Private components As System.ComponentModel.IContainer
+        Dim CNTM_SELECTED_ITEM As Integer 'activate alternative context menu (0= no ALT MENU, 1 = PLATE PROPERTIES WINDOW ONLY. 2= 4 SIDE PRESSURE WINDOW ONLY)
+        Dim Sel_Act As Integer  'SELECT = 0, DESELECT = 1 (BASED ON ACTIVATE DEACTIVATE FUNCTIONS
+        Dim MapBMP As Bitmap
+        Public PosTemp As PointF
+        Public Const SEL_ITEM_SUBWAYLINE As Integer = 23
+        Public Const SEL_ITEM_STEELCONNECTION As Integer = 26
+        Public Const SEL_ITEM_SUPPORTELEMENT_GROUP As Integer = 30
+        Public Const SEL_ITEM_UTILITYNETWORK = 32
+        Dim mouseisrolling As Boolean
 End Class
 End Namespace

@@ -33,7 +33,7 @@ Partial Class FRM_Footing
     Friend WithEvents CBX_lateralResMethod As System.Windows.Forms.ComboBox
     Friend WithEvents BTN_importPiles As Elegant.Ui.Button
     Friend WithEvents BTN_importPointLoads As Elegant.Ui.Button
-    Private WithEvents BTN_importProperties As Elegant.Ui.Button
+    Friend WithEvents BTN_importProperties As Elegant.Ui.Button
     Friend WithEvents TabPage4 As TabPage
     Friend WithEvents BTN_REGEN_REINF As Elegant.Ui.Button
     Friend WithEvents GRB_BARS As GroupBox

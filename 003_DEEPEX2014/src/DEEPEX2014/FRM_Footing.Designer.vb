@@ -67,5 +67,10 @@ Partial Class FRM_Footing
     Friend WithEvents Label16 As Windows.Forms.Label
     Friend WithEvents LAB_F2 As Windows.Forms.Label
     Friend WithEvents TXT_Fx As Windows.Forms.TextBox
+    Private MyZmin As Double
+    Private MyZmax As Double
+    Private xINIT As Double
+    Private yINIT As Double
+    Private pINIT As Double
 End Class
 End Namespace

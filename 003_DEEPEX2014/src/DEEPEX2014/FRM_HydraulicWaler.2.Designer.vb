@@ -61,5 +61,6 @@ Partial Class FRM_HydraulicWaler
     Friend WithEvents Label11 As System.Windows.Forms.Label
     Friend WithEvents TXT_HYDout_Mall As System.Windows.Forms.TextBox
     Friend WithEvents Label12 As System.Windows.Forms.Label
+    Private components As System.ComponentModel.IContainer
 End Class
 End Namespace

@@ -24,8 +24,8 @@ Partial Public Class FRM_HydraulicWaler
     ''' selected row index is used directly as an index into HW.
     ''' </summary>
     Friend HW As New List(Of HydraulicWale)
-    Private nSelected As Integer = -1
-    Private Lindx As New List(Of Double)
+    Public nSelected As Integer = -1
+    Public Lindx As New List(Of Double)
 
     ''' <summary>
     ''' Builds the form only to record its controls into the XML document. No project data is loaded

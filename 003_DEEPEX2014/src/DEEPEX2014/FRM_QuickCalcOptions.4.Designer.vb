@@ -71,5 +71,8 @@ Partial Class FRM_QuickCalcOptions
     Friend WithEvents Label53 As System.Windows.Forms.Label
     Friend WithEvents Label54 As Label
     Friend WithEvents Panel1 As Panel
+    Private components As System.ComponentModel.IContainer
+    Private EditRight1 As Boolean
+    Private EditBoth1 As Boolean
 End Class
 End Namespace

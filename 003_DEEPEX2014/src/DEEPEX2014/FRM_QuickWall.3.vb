@@ -4,8 +4,6 @@ Namespace DEEPEX2014
 Partial Public Class FRM_QuickWall
     Inherits System.Windows.Forms.Form
 
-    Dim Wtemp As New Wall 'This is the wall
-    Dim WtempI As New WallInstance
 
     ''' <summary>
     ''' Runs the whole edit cycle: builds the form, shows it modally, then applies the edits. nW1 is

@@ -265,7 +265,7 @@ Partial Public Class FRM_SeismicNew
             S0 = TXT_EQ_S.Text
             Imp = TXT_EQ_I.Text
 
-            Dim MySeismicExe = New EST_Seismic.EST_DxPermissibleEC8_EQ(0, R0, S0, StHeight, AB0, Imp)
+            Dim MySeismicExe = New EST_DxPermissibleEC8_EQ(0, R0, S0, StHeight, AB0, Imp)
 
             If MySeismicExe.Result = True Then
 

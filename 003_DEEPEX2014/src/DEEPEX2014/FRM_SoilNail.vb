@@ -40,7 +40,6 @@ Partial Public Class FRM_SoilNail
     ''' The only Public field here, so code outside the class can read and set it directly. It is
     ''' False until some code assigns it.
     ''' </summary>
-    Public GetValues As Boolean
 
 End Class
 

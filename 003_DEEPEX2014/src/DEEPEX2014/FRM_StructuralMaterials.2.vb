@@ -198,7 +198,6 @@ Partial Public Class FRM_StructuralMaterials
   Private GridsAreUpdatingB As Boolean = False
   Private List_ModeB As Boolean = True
 
-  Private Mgfrp As New List(Of GFRP_Material) 'LOCAL GFRP ARRAY FOR ACTIONS IN THIS FORM
   Private MGFRPindex As New List(Of Integer)
 End Class 'FRM_StructuralMaterials
 End Namespace

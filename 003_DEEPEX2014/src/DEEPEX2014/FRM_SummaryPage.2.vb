@@ -27,7 +27,6 @@ Partial Public Class FRM_SummaryPage
     ''' Declared with upper bound 27, so the array holds 28 slots, indexes 0 through 27. Every slot
     ''' stays Nothing until a page is assigned to it.
     ''' </summary>
-    Private tabPages(27) As Windows.Forms.TabPage
 
 
 

@@ -9,7 +9,7 @@ Partial Public Class FRM_TunnelSec
     ''' <summary>
     ''' A new CADwindowTunnel is created for every form instance, before the constructor body runs.
     ''' </summary>
-    Private Cadwindow As CADwindowTunnel = New CADwindowTunnel()
+    Private WithEvents Cadwindow As CADwindowTunnel = New CADwindowTunnel()
     ''' <summary>
     ''' Starts False for every new form; nothing in the constructor changes it.
     ''' </summary>

@@ -16,8 +16,8 @@ Partial Public Class FRM_UserConcreteSection
     ''' Dim at class level declares Private fields, so only code inside this partial class can reach
     ''' them, across all of its files.
     ''' </summary>
-    Dim MyC1 As ConcreteSection
-    Dim DetailSec As ConcreteDetailedSection
+    Friend MyC1 As ConcreteSection
+    Friend DetailSec As ConcreteDetailedSection
     Dim Wtemp As ConcreteSection
     Dim El_Type As Integer
     Public ValuesChanged As Boolean

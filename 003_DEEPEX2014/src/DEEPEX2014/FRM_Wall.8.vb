@@ -5,16 +5,10 @@ Partial Public Class FRM_Wall
     Inherits System.Windows.Forms.Form
 
 #Region "Designer Elements"
-    WithEvents RB_SheetPile As Elegant.Ui.RadioButton,
-    RB_SoldierPile As Elegant.Ui.RadioButton, RB_Custom As Elegant.Ui.RadioButton,
-    RB_SPTCWall As Elegant.Ui.RadioButton, RB_DiaphragmWall As Elegant.Ui.RadioButton,
-    RB_TangentPile As Elegant.Ui.RadioButton, RB_SecantPile As Elegant.Ui.RadioButton
-    WithEvents TXT_Sact As Elegant.Ui.TextBox, TXT_Spas As Elegant.Ui.TextBox, TXT_Swall As Elegant.Ui.TextBox,
-    TXT_NRtop As Elegant.Ui.TextBox, TXT_AsBot As Elegant.Ui.TextBox, TXT_AsTop As Elegant.Ui.TextBox
-    WithEvents CBX_Rbot As Elegant.Ui.ComboBox, CBX_Rtop As Elegant.Ui.ComboBox
-    WithEvents TXT_Bf As Elegant.Ui.TextBox, TXT_D As Elegant.Ui.TextBox,
-    TXT_Ixx As Elegant.Ui.TextBox, TXT_Bw As Elegant.Ui.TextBox,
-    TXT_Afix As Elegant.Ui.TextBox, TXT_Swater As Elegant.Ui.TextBox
+    WithEvents RB_SheetPile As Elegant.Ui.RadioButton
+    WithEvents TXT_Sact As Elegant.Ui.TextBox
+    WithEvents CBX_Rbot As Elegant.Ui.ComboBox
+    WithEvents TXT_Bf As Elegant.Ui.TextBox
 #End Region
 
 #Region "Diaphragm Data"

@@ -893,7 +893,7 @@ L0:                 WPS(i_per).SEGS(J).EndPT.N1 = I2
             seg_cnt.SEGS(n).Copy(newItem, True, "", Project3D, True)
             newItem.Name = "SEG" & n + 1
             newItem.Tag = WPS(selectedWP).GetNextAvailableSegmentTag()
-            newItem.Items = New WallSegmentDx()
+            newItem.Items = New DeepExLink.WallSegmentDx()
             newItem.Items.useSingleSection = True
             newItem.Items.SetSingleSection(Project3D.WallSections(newItem.WallSectionIndex).Tag)
             For Each itm In newItem.Items.ItemList
@@ -909,7 +909,7 @@ L0:                 WPS(i_per).SEGS(J).EndPT.N1 = I2
         Else
             newItem.Name = "SEG 1"
             newItem.Tag = WPS(selectedWP).GetNextAvailableSegmentTag()
-            newItem.Items = New WallSegmentDx()
+            newItem.Items = New DeepExLink.WallSegmentDx()
             newItem.Items.useSingleSection = True
             newItem.Items.SetSingleSection(Project3D.WallSections(newItem.WallSectionIndex).Tag)
             'Calculate default wall length

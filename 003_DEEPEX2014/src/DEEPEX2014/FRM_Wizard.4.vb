@@ -24,7 +24,7 @@ Partial Public Class FRM_Wizard
     Dim SheetPileChanged As Boolean = False
     Dim GridsAreUpdatingB As Boolean = False
     Dim FormIsUpdating As Boolean = True
-    Dim MyProblemType As Integer = 0
+    Public MyProblemType As Integer = 0
 
 
     Dim nHYDselect As Integer = 0

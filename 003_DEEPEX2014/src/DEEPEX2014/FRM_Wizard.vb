@@ -68,7 +68,6 @@ Partial Public Class FRM_Wizard : Inherits Form
 #End Region
 
 #Region "DECLARATIONS2"
-    Public Tbase As Double
 #End Region
 
     Friend WithEvents LAB_L15 As Elegant.Ui.Label

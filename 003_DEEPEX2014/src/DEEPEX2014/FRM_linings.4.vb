@@ -6,7 +6,6 @@ Namespace DEEPEX2014
 Partial Public Class FRM_linings
     Inherits System.Windows.Forms.Form
 
-    Dim Winst As New WallInstance
 
     ''' <summary>
     ''' Opens the dialog itself and returns only after it closes. nWindex must be a valid index into

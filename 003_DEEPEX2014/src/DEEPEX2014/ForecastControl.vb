@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Class ForecastControl
+Public Class ForecastControl
     Public Checkpredict As Boolean = False
     Public DesignSectionIndex As Integer = -1
     Public GotInputs As Boolean = False

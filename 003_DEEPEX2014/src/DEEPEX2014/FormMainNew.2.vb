@@ -75,7 +75,7 @@ Partial Public Class FormMainNew
     Public SpaceTyp As Double = 10, doNotRepaint As Boolean = False   'Typical Distance for help lines, radius of Eraise
     Public SEL_T As Integer = -1
 
-    Dim MyTimer As New System.Windows.Forms.Timer
+    Private WithEvents MyTimer As New System.Windows.Forms.Timer
     Dim TimeMousePressed As Double = 0
     Dim TimeMousePressedDragLimit As Double = 300
 

@@ -37,12 +37,10 @@ Partial Public Class FormMainNew
     Private CurrentTrain As Integer
     Private currentContext As BufferedGraphicsContext
 
-    Dim CurrentItemIndex As Integer
 
     Public nSectionCur As Integer
     Private limYmin As Double
     Private limYmax As Double
-    Private doNotRepaint As Boolean
 
 #End Region
 
@@ -128,8 +126,6 @@ Partial Public Class FormMainNew
 
     Private tempSubwayLineIsVisible As Boolean
 
-    Private SubwayX As Double
-    Private SubwayY As Double
 
 #End Region
 

@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Module MOD_GlobalFEM3Dresults
+Public Module MOD_GlobalFEM3Dresults
 
     ''' <summary>
     ''' Extreme 3D finite-element results, all 0 until set. N11max, N22max, RMAX, RMIN and the _WALL

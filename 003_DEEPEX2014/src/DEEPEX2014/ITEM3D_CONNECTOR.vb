@@ -2,7 +2,7 @@ Imports System.Runtime.InteropServices
 Imports System.Xml
 
 Namespace DEEPEX2014
-Module MOD_ITEM3D_CONNECTOR
+Public Module MOD_ITEM3D_CONNECTOR
 	''' <summary>
 	''' Z is left out of Clone and of the XML methods, so a copy or a loaded connector has Z = 0.
 	''' </summary>

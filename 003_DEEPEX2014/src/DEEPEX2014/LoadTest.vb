@@ -1,7 +1,7 @@
 Namespace DEEPEX2014
-Module MOD_LoadTest
+Public Module MOD_LoadTest
 
-    Class LoadTest
+    Public Class LoadTest
         Public Name As String = "Load test"
         Public MyDate As Date = Today
         Public MyOperator As String = " "

@@ -9,7 +9,6 @@ Partial Class FormMainNew
     Friend WithEvents BLDG_DEACT As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents BLDG_EDIT As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MNU_CopyScreen As System.Windows.Forms.MenuItem
-    Private WithEvents MyTimer As Timer
     Friend WithEvents MNU_AddSoilChanges As System.Windows.Forms.MenuItem
     Friend WithEvents MNU_Change_FR As System.Windows.Forms.MenuItem
     Friend WithEvents MNU_Change_c As System.Windows.Forms.MenuItem

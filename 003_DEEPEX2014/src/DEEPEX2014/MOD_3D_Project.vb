@@ -2,7 +2,7 @@ Option Explicit On
 Imports DeepEx2.TimeEvents
 
 Namespace DEEPEX2014
-Partial Module MOD_3D_Project
+Partial Public Module MOD_3D_Project
     ''' <summary>
     ''' No initializer, so this is Nothing until set. Path code must handle that case.
     ''' </summary>

@@ -57,7 +57,7 @@ Partial Module MOD_3D_Wizard
 
                             Dim Item As MOD_UtilityLines.ItemLinePoint = P3.UtilityNetworks(Intersection.ItemIndex).Items(InterSectionItem.ItemIndex).Items(InterSectionItem.Itms(i))
                             Dim ItemSegment As MOD_UtilityLines.ItemLineSegment = P3.UtilityNetworks(Intersection.ItemIndex).Items(InterSectionItem.ItemIndex)
-                            Dim DS As MOD_SubwayAlignment.ConstructionSection
+                            Dim DS As MOD_SubwayAlignment.SubwayConstructionSection
                             FistStageTunnelsActive = -1
 
                             ' The loop includes N_Stages, so N_Stages + 1 stages are checked. Only

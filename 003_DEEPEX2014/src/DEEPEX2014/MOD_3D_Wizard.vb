@@ -12,7 +12,7 @@ Imports DEEPEX.Module_AutodeskRVT.modRVT.SupportElements
 Imports DEEPEX.Module_AutodeskRVT.modRVT
 Imports DEEPEX2014.MOD_3D_Project.Project3D_Deep
 Namespace DEEPEX2014
-Partial Module MOD_3D_Wizard
+Partial Public Module MOD_3D_Wizard
     Partial Class WizardDeepEX3D
 #Region "Model Wizard Functions"
 

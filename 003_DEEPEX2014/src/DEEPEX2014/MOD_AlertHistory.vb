@@ -1,7 +1,7 @@
 Imports System.Xml
 
 Namespace DEEPEX2014
-Module MOD_AlertHistory
+Public Module MOD_AlertHistory
     Public Class AlertHistory
         Public Class AlertConnectionTypes
             Public Const TYPE_TOPOMEASUREMENTSET As Integer = 0

@@ -16,7 +16,7 @@ Imports DeepEx2014.MOD_WallPerimeters
 Imports DeepEx2014.MOD_Slabs3D
 
 Namespace DEEPEX2014
-Module MOD_Anchors3D
+Public Module MOD_Anchors3D
 
 
 	Sub Delete_Anchor3D(ByRef A3D As List(Of Anchor3D), ByRef n As Int32, Optional ByVal UpdateSupportInModel As Boolean = True)
@@ -33,7 +33,7 @@ Module MOD_Anchors3D
 	''' A 3D ground anchor. It keeps its start and end connections, geometry and per-stage
 	''' activation, plus the support used for results.
 	''' </summary>
-	Class Anchor3D
+	Public Class Anchor3D
 
 		Public Name, Tag As String
 

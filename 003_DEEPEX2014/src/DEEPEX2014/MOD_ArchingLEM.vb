@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Module MOD_ArchingLEM
+Public Module MOD_ArchingLEM
     Public Class ArchingEquationsLEM
         Public ConsiderArching As Boolean = False
         Public AFactor As Double = 0.055

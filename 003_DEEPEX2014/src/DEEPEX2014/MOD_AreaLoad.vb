@@ -11,7 +11,7 @@ Imports DEEPEX2014.ModBorings
 #End Region
 
 Namespace DEEPEX2014
-Module MOD_AreaLoad
+Public Module MOD_AreaLoad
 
 #Region "Area Load Class"
 

@@ -1,6 +1,6 @@
 Imports System.Xml
 Namespace DEEPEX2014
-Module MOD_BaseFooting
+Public Module MOD_BaseFooting
 
     Public Class BaseFooting
         Public Width As Double

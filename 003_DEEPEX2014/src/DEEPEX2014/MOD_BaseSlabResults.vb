@@ -1,7 +1,7 @@
 Imports System.Math
 
 Namespace DEEPEX2014
-Module MOD_BaseSlabResults
+Public Module MOD_BaseSlabResults
 Public Structure BaseSlabStageResults
     '----FORCES
     Dim MI() As Double  'moment I node  [kNmm/m]

@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Module MOD_BasementWall
+Public Module MOD_BasementWall
     Public Class BasementWall
         Public NAME As String
         Public TAG As String

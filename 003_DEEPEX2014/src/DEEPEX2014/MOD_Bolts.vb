@@ -6,7 +6,7 @@ Imports System.Xml
 Imports Newtonsoft.Json
 
 Namespace DEEPEX2014
-Module MOD_Bolts
+Public Module MOD_Bolts
 #Region "Bolts"
     ''' <summary>
     ''' Dimensions and strengths are held in project units. In the ASTM methods only type 0 uses Fy

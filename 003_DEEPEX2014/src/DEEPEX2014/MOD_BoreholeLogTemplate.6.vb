@@ -157,7 +157,7 @@ Partial Module MOD_BoreholeLogTemplate
 
 End Module
 
-Module MOD_BoreholeSample
+Public Module MOD_BoreholeSample
 
     ''' <summary>
     ''' A value of -1 in the counts, NSPT, TCR, SCR, RQD, FI and DataBaseID marks it as not set.

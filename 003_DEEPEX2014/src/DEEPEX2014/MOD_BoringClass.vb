@@ -1,7 +1,7 @@
 Imports System.Xml
 
 Namespace DEEPEX2014
-Module MOD_BoringClass
+Public Module MOD_BoringClass
 
     Public BoringShow_OnActualLocation As Integer = 0
     Public BoringShow_OnSide As Integer = 1

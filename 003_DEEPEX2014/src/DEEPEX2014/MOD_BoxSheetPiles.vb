@@ -1,7 +1,7 @@
 Imports System.Xml
 
 Namespace DEEPEX2014
-Module MOD_BoxSheetPiles
+Public Module MOD_BoxSheetPiles
 
     ''' <summary>
     ''' Holds one box pile as two SheetPile records. SheetEquivalent carries the combined box

@@ -1,7 +1,7 @@
 Imports System.Xml
 
 Namespace DEEPEX2014
-Module MOD_BracingLine3D
+Public Module MOD_BracingLine3D
 
     Public Class BracingLine3D
 

@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Module MOD_BuildingClassification
+Public Module MOD_BuildingClassification
     ''' <summary>
     ''' Inputs and results of one building's assessment. Each criterion field holds a position in
     ''' the matching list of a BuildingDamageClassProfile, not a measured value: for RC,

@@ -1,7 +1,7 @@
 Imports ValriLix.Dtm
 
 Namespace DEEPEX2014
-Module MOD_BuildingDamage
+Public Module MOD_BuildingDamage
     Public Enable_BuildingDamage As Boolean = True
 
     '28.05.20 - started to create a class object for each wall results of a wall that collects the results and stages;

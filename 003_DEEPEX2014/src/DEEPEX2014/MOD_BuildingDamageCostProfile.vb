@@ -1,9 +1,9 @@
 Namespace DEEPEX2014
-Module MOD_BuildingDamageCostProfile
+Public Module MOD_BuildingDamageCostProfile
 
 
 #Region "cost analysis settings"
-    Class BuildingDamageCostAnalysisSettings
+    Public Class BuildingDamageCostAnalysisSettings
         Public AnalysisMode As Integer = 0 '0 screen display only, 1 all profiles output in CSV, 2 structure based output in CSV
 
 
@@ -68,7 +68,7 @@ Module MOD_BuildingDamageCostProfile
 #End Region
 
 #Region "profiles"
-    Class BuildingDamageCostProfile
+    Public Class BuildingDamageCostProfile
         Public NAME As String = "Building damage cost profile"
         Public TAG As String 'BLDGP_n
 
@@ -499,7 +499,7 @@ Module MOD_BuildingDamageCostProfile
 
     End Class
 
-    Class BuildingDamageCost
+    Public Class BuildingDamageCost
         Public COST_AVERAGE As Double '/unit building area
         Public COST_95_PERCENT As Double '/unit building area
         Public TOTAL_AVERAGE_COST As Double

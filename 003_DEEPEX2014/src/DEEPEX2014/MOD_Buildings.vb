@@ -1,7 +1,7 @@
 Imports DeepEx2014
 
 Namespace DEEPEX2014
-Partial Module MOD_Buildings
+Partial Public Module MOD_Buildings
 
 #Region "Print Results to text file"
     '-----------------------------------------------------------------------------------------------------------------------------------------------

@@ -42,7 +42,7 @@ Module MOD_COST
     ''' nested cost structures, such as SP_INST in C_WALL, are references, so copies share those
     ''' arrays.
     ''' </summary>
-    Structure COST
+    Public Structure COST
         'block costs
         Dim Include_MOB As Boolean 'mobilization
         Dim Include_Over As Boolean 'overhead and profit
@@ -195,7 +195,7 @@ Module MOD_COST
         'update from deepex 7.5----------------------------------------------------
     End Structure
 
-    Structure StageCost
+    Public Structure StageCost
         Dim C_Total As Double 'total cost [dollars]
         Dim C_TotalPerExcA As Double 'total cost [dollars] normalized with excavation area and length (only at end of construction)
         Dim C_TotalBasic As Double 'total basic cost [dollars]

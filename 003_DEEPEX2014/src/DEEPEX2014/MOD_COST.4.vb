@@ -5,7 +5,7 @@ Imports DEEPEX2014.SnapTypes
 Imports System.Xml
 Imports DEEPEX2014.LibraryOptions
 Namespace DEEPEX2014
-    Partial Friend Module MOD_COST
+    Partial Public Module MOD_COST
 
         ''' <summary>
         ''' Fills C from the child elements of wn, matching each one by local name. Element order

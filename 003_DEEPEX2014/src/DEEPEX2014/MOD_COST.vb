@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Partial Module MOD_COST
+Partial Public Module MOD_COST
 
 #Region "Parametre d'ouvrage"
     ''' <summary>

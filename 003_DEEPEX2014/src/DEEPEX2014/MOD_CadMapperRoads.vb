@@ -1,7 +1,7 @@
 Imports System.Xml
 
 Namespace DEEPEX2014
-Module MOD_CadMapperRoads
+Public Module MOD_CadMapperRoads
 #Region "Classes"
     Public Class CadMapperRoads
         Public Name As String

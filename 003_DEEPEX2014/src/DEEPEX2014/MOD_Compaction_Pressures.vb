@@ -5,7 +5,7 @@ Imports DEEPEX2014.MOD_Walls
 Imports DEEPEX2014.MODsoils
 
 Namespace DEEPEX2014
-Module MOD_Compaction_Pressures
+Public Module MOD_Compaction_Pressures
     Public Class CompactionPressureCalculator
         ''' <summary>
         ''' This is the formula for the Lateral Stress due to a Surface vertical line load. 

@@ -1,7 +1,7 @@
 Imports System.Xml
 
 Namespace DEEPEX2014
-Partial Module MOD_Concrete
+Partial Public Module MOD_Concrete
 
     Public Rebars() As Rebar
     Public ConcreteCodes() As ConcreteCode

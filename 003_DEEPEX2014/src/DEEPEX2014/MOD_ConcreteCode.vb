@@ -1,7 +1,7 @@
 Imports System.Math
 
 Namespace DEEPEX2014
-Module MOD_ConcreteCode
+Public Module MOD_ConcreteCode
     Public Sub SetDefaultConcreteCodes()
         Try
             ' The ReDim only gives a slot to hold an instance to call through. SubSetDefaultCodes

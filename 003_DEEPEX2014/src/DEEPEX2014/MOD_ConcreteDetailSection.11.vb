@@ -340,7 +340,7 @@ Partial Module MOD_ConcreteDetailSection
         Dim Force As Double
 
     End Structure
-    Structure sNode
+    Public Structure sNode
 
         '''<summary>
         '''Name of the Node

@@ -1,7 +1,7 @@
 Imports System.Drawing.Drawing2D
 
 Namespace DEEPEX2014
-Partial Module MOD_ConcreteDetailSection
+Partial Public Module MOD_ConcreteDetailSection
     Public MyHighlightPen As New Pen(Color.Orange, 2)
 
     Public Function Snode_FindProjectionPointToLine(ByRef S0 As sNode, ByRef angle As Double, ByRef S As sNode, ByRef Sp As sNode) As Boolean

@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Module MOD_ConcreteElements
+Public Module MOD_ConcreteElements
     Public Sections_Beams() As ConcreteSection
     Public Sections_Columns() As ConcreteSection
 

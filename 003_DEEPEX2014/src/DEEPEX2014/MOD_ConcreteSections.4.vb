@@ -9,7 +9,7 @@ Imports System.Runtime.InteropServices
 Imports System.Text.Json
 
 Namespace DEEPEX2014
-Partial Friend Module MOD_ConcreteSections
+Partial Public Module MOD_ConcreteSections
 #Region "Concrete Sections"
 
 

@@ -2,7 +2,7 @@ Imports DEEPEX2014.ModMain.Input_Classes
 Imports DEEPEX2014.MOD_Materials
 Imports DEEPEX2014.MOD_Concrete
 Namespace DEEPEX2014
-Partial Friend Module MOD_ConcreteSections
+Partial Public Module MOD_ConcreteSections
 
     Partial Public Class ConcreteSection
 

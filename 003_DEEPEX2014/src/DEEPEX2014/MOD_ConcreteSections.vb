@@ -2,7 +2,7 @@ Imports DEEPEX2014.MOD_Concrete
 Imports DEEPEX2014.MOD_ConcreteElements
 
 Namespace DEEPEX2014
-Partial Module MOD_ConcreteSections
+Partial Public Module MOD_ConcreteSections
     Public Const PLACE_REBARS_ALWAYS As Integer = 0
     Public Const PLACE_REBARS_MIDDLE As Integer = 1
     Public Const PLACE_REBARS_ENDS As Integer = 2

@@ -56,7 +56,7 @@ End Module
 ''' tunnel time events identofies all sections where tunnel by milestone is available for construction
 ''' </summary>
 ''' <remarks></remarks>
-Module MOD_TunnelTimeEvents
+Public Module MOD_TunnelTimeEvents
     Public Class TunnelTimeEvent
         ''' <summary>
         ''' Shared by all instances; it is saved and loaded with the list so that new tags continue

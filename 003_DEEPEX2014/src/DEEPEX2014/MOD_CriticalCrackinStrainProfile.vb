@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Module MOD_CriticalCrackinStrainProfile
+Public Module MOD_CriticalCrackinStrainProfile
     Public CriticalCrackingStrainProfiles As New List(Of CriticalCrackingStrainProfile)
     ''' <summary>
     ''' One catalogue entry: a wall or construction type from a published test, holding one or more

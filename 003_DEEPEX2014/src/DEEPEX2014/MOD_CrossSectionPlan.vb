@@ -1,7 +1,7 @@
 Imports System.Xml
 
 Namespace DEEPEX2014
-Module MOD_CrossSectionPlan
+Public Module MOD_CrossSectionPlan
 
     Public Class CrossSectionPlan
         Public Name As String

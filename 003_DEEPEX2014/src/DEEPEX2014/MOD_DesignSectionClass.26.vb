@@ -1,7 +1,6 @@
 Namespace DEEPEX2014
 Partial Module MOD_DesignSectionClass
     Partial Public Class DesignSection
-        Public Const SurchargeMethod_Wedge_SoilThrustFirst As Int32 = 10
 
         Public Function HasFlood(ByRef MyN As Integer, Optional DrawFloodB As Boolean = True) As Boolean
             ' When DrawFloodB is False this reports no flood, whatever the stage settings are.

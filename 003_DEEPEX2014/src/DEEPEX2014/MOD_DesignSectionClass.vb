@@ -4,7 +4,7 @@ Option Explicit On
 Imports System.Xml
 
 Namespace DEEPEX2014
-Partial Module MOD_DesignSectionClass
+Partial Public Module MOD_DesignSectionClass
 
     ''' <summary>
     ''' These are plain Integer codes rather than an Enum, so any Integer can be stored. LONG is 0,
@@ -204,7 +204,7 @@ Partial Module MOD_DesignSectionClass
         Public UseFE As Boolean 'Indicator for whether or not to use the the conventional Soil-Structure Interaction Approach (SSIA, Finite Element designated below FEM)
         Public PerformFEMinclinometerMatching As Boolean = False 'Indicator for whether or not to perform Inclinometer matching for FEM results
         Public RunFromLastStage As Boolean = False
-        Public femInteractorSYS As FEmodelInteractor.systematicInteractor
+        Friend femInteractorSYS As systematicInteractor
         Public MeshDiscritization As Integer = 1 '0=Very Coarse,1=Coarse,2=Medium,3=Fine
         Public FEMcombinealgorithms As Integer = 1 '0=Elasto-Plastic, 1=Mohr-Coulomb 2=HS
         Public AlgorithmicMethod As Integer

@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Module MOD_DesignSectionTagManager
+Public Module MOD_DesignSectionTagManager
     Public Class DesignSectionTagManager
 
         ''' <summary>

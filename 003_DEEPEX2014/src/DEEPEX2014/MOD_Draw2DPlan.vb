@@ -5,7 +5,7 @@ Imports DEEPEX2014.ModMain
 
 
 Namespace DEEPEX2014
-Module MOD_Draw2DPlan
+Public Module MOD_Draw2DPlan
 
     Public ApiKeyGMAPS As String = "YOUR_GOOGLE_MAPS_API_KEY"
 

@@ -31,8 +31,8 @@ Partial Module MOD_DrawDeepEX2D
             ' down.
             Dim YL As Integer = Zo - 40
             Dim DY As Integer = 7
-            Dim NoteP As New Point
-            Dim NotePP As New Point
+            Dim NoteP As New System.Drawing.Point
+            Dim NotePP As New System.Drawing.Point
             ' This counts the legends placed. It stays -1 when none is drawn, which leaves YL
             ' where it was.
             Dim nD As Integer = -1 'counter per accross section

@@ -89,7 +89,7 @@ Namespace DEEPEX2014
         End Class
     End Module
 
-    Module MOD_EnvelopeCalculations
+    Public Module MOD_EnvelopeCalculations
 
 
         Public Class ApparentPressureEnvelope

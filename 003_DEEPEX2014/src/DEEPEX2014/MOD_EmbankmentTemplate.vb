@@ -1,6 +1,6 @@
 Imports System.Xml
 Namespace DEEPEX2014
-Module MOD_EmbankmentTemplate
+Public Module MOD_EmbankmentTemplate
     Public Class EmbankmentTemplate
         Public NAME As String
         Public TAG As String

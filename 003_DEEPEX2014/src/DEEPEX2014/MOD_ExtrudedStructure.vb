@@ -2,7 +2,7 @@ Imports GeometryLib
 Imports Clipper2Lib
 
 Namespace DEEPEX2014
-Partial Module MOD_ExtrudedStructure
+Partial Public Module MOD_ExtrudedStructure
     Partial Public Class ExtrudedStructure
         ''' <summary>
         ''' Shared across all structures. ReadXMLlist fills it only while it is 0.

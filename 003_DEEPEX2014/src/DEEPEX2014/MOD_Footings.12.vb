@@ -23,8 +23,6 @@ Partial Module MOD_Footings
         Public DetectPath As MOD_NewDrawingFunctions.DetectionPath
         Public DetectPathPlan As MOD_NewDrawingFunctions.DetectionPath
 
-        Public Hwalls As Double  'height of shoring walls
-        Public Twalls As Double 'thickness of soil mix walls if selected.
 
         ''' <summary>
         ''' Net plan area of the outline. Clamped at zero because subtracting pile areas can exceed

@@ -24,7 +24,6 @@ Partial Module MOD_Footings
         Public IsActive() As Boolean
         Public P() As Double
         Public THETA As Double
-        Public Piles As List(Of FootingPile)
 
 
         ''' <summary>

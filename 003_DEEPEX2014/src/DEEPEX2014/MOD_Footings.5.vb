@@ -6,18 +6,10 @@ Partial Module MOD_Footings
 
 
 
-        Public LoadingMode As Int32
 
-        Public MyLoads As List(Of LoadGroup)
 
-        Public RestrainSlabSprings As List(Of slabSpring)
 
-        Public MyAreaLoads As List(Of AreaLoad)
-        Public MyLinearLoads As List(Of LinearLoad)
 
-        Public Shared ShowReinforcementNames As Boolean
-        Public Shared ShowPunchingChecks As Boolean
-        Public Shared ShowPunchingChecksTensionOnly As Boolean
 
         ''' <summary>
         ''' Draws the footing in plan. Later steps paint over earlier ones, so the fill comes first,

@@ -8,9 +8,7 @@ Partial Module MOD_Footings
     Partial Class Footing
 
 
-        Public RES As PileCapResults
 
-        Public PunchingResults As PunchingResultsHolder
 
         Public Sub DrawFullAreaLoadSide(ByRef g As Graphics, ByRef q As Double, Xo As Integer, Yo As Integer, ByRef MyG As GraphSetting, ByVal MyI As ProjectInformation, SCLLoad As Double, ByRef ShowTransparentB As Boolean, ByRef TranLevel As Integer, ByRef MyFont As Font, MyC As Color, ByRef x1 As Double, ByRef x2 As Double, ByRef z1 As Double, ByRef IsActiveB As Boolean)
             ' The local RES shadows the PileCapResults field for the whole of this method.

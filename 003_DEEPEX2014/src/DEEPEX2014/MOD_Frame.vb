@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Module MOD_Frame
+Public Module MOD_Frame
     Public Class Joint
         Public Name As String
         Public Beam_indexes() As MemberConnection

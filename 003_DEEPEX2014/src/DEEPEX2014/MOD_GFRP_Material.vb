@@ -1,9 +1,9 @@
 Namespace DEEPEX2014
-Module MOD_GFRP_Material
+Public Module MOD_GFRP_Material
 
     Public GFRP_Materials As New List(Of GFRP_Material)
 
-    Class GFRP_Material
+    Public Class GFRP_Material
         Public Name As String
         Public E As Double
         Public DiamCombos As New List(Of DiamStressCombo)

@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Module MOD_Geogrids
+Public Module MOD_Geogrids
     ''' <summary>
     ''' Reads one block written by SteelStripsToString: a header line, a line with the last index,
     ''' one record per strip, then the end line. n is the read position in e and moves forward with

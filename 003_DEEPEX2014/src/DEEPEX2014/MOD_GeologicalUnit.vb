@@ -1,7 +1,7 @@
 Imports DEEPEX2014.calnotoCad
 
 Namespace DEEPEX2014
-Module MOD_GeologicalUnit
+Public Module MOD_GeologicalUnit
     Public selectedPattern As sDxfHatchPattern
     Public HatchPatternStorage As New HatchPatternStorage
 

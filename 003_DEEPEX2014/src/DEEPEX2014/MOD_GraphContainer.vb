@@ -1,6 +1,6 @@
 Imports System.Xml
 Namespace DEEPEX2014
-Module MOD_GraphContainer
+Public Module MOD_GraphContainer
 #Region "GRAPH_CONTAINER_CLASSES"
     Public Class GraphContainer
 

@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Module MOD_HDPE_MATERIALS
+Public Module MOD_HDPE_MATERIALS
 
     ''' <summary>
     ''' One row of the strength table: the strengths Ft, Fb and Fv with E at one Temperature.

@@ -38,7 +38,6 @@ Partial Module MOD_Helical
         Public Qshaft As Double
         Public DFRP As Double
         Public DFRC As Double
-        Public LimitSVE As Double
         Public UseSoilBonds As Boolean
         Public IncludeShaftFriction As Double
         Public ShaftIsGrouted As Boolean

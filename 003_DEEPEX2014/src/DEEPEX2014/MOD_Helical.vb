@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Partial Module MOD_Helical
+Partial Public Module MOD_Helical
     Public EnableHelicalAnchors As Boolean = False
 
     Public Show_ResultCylinder As Boolean

@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Module MOD_HelicalDisturbanceFactors
+Public Module MOD_HelicalDisturbanceFactors
     ''' <summary>
     ''' Per-plate installation disturbance factors, with index 0 for the first plate. The four
     ''' arrays are read and written by the same index, so they are kept at the same length.

@@ -3,7 +3,7 @@ Namespace DEEPEX2014
 ''' Holds the PYresponse copy helpers, the per-stage pile result store and the structures those
 ''' results use.
 ''' </summary>
-Module MOD_HelicalPileResults
+Public Module MOD_HelicalPileResults
 
     ''' <summary>
     ''' P1 is the source and P2 the target. A blank P1 name keeps whatever name P2 already had.

@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Module MOD_HelicalTorqueInstallProfiles
+Public Module MOD_HelicalTorqueInstallProfiles
 
 
     ''' <summary>

@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Partial Module MOD_HydraulicStruts
+Partial Public Module MOD_HydraulicStruts
 
     'hydraulic strut type #1
     'has an inside pipe that has a single moving piece identified as the Hydraulic Unit

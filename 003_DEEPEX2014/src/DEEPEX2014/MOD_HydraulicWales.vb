@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Module MOD_HydraulicWales
+Public Module MOD_HydraulicWales
 
 #Region "Classes"
     Public Class HydraulicWale

@@ -13,7 +13,6 @@ Partial Module MOD_ImportCPT
         ''' <summary>
         ''' This value is passed unchanged to every point's ProcessDataPoint.
         ''' </summary>
-        Public nKT As Double
 
         ''' <summary>
         ''' These maxima and the minimum are set at the end of ProcessProperties and scale the qt

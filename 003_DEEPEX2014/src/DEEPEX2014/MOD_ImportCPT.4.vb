@@ -10,7 +10,6 @@ Partial Module MOD_ImportCPT
         ''' </summary>
         Public Name As String
         Public Number_of_Samples As Integer
-        Public alpha As Double
         Public x As Double
 
 

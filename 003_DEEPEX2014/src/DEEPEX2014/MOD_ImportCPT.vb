@@ -5,7 +5,7 @@ Imports System.Xml
 
 
 Namespace DEEPEX2014
-Partial Module MOD_ImportCPT
+Partial Public Module MOD_ImportCPT
     Public ImportCPTdirectory As String
     Private Declare Sub ExportCPTLog Lib "geologismiki.dll" (ByRef OutputPath As String, ByRef InputFile As String, ByVal AutoSelect As Boolean)
 

@@ -7,7 +7,7 @@ Imports ZedGraph
 Imports System.IO
 
 Namespace DEEPEX2014
-Partial Module MOD_InclinoViewer
+Partial Public Module MOD_InclinoViewer
     Public Const Type_CumA_Max As Integer = 0
     Public Const Type_CumA_Min As Integer = 1
     Public Const Type_CumA_ABS As Integer = 2

@@ -5,7 +5,7 @@ Namespace DEEPEX2014
 ''' Lagging checks between piles. Timber, concrete slab and steel plate lagging share this code;
 ''' LagType 0 is timber, 1 is concrete and 2 is steel plate throughout.
 ''' </summary>
-Module MOD_Lagging
+Public Module MOD_Lagging
     ''' <summary>
     ''' Replaces the array with exactly three timber sections of thickness T, T + DT, T + 2DT. For
     ''' unit systems below 2 these are 2, 3 and 4; otherwise 5, 7 and 9, rescaled to the current
@@ -1421,7 +1421,7 @@ ONLY_USE_WALL_SECTION:
 
     End Function
 
-    Class TimberLagging
+    Public Class TimberLagging
         Public Name As String
         Public Thick As Double
         Public TimberMat_Index As Integer
@@ -1771,7 +1771,7 @@ ONLY_USE_WALL_SECTION:
         End Function
 
     End Class
-    Class ConcreteLagging
+    Public Class ConcreteLagging
         Public MySlab As ConcreteSection
         Public ArchAngle As Double   'arch angle in degrees
         Shared Sub WriteXMLarray(ByRef wn As XmlWriter, ByRef T() As ConcreteLagging, ByRef GENNAME As String)
@@ -1890,7 +1890,7 @@ ONLY_USE_WALL_SECTION:
     ''' Pressure and bending options for one wall. The defaults are 0.6 of the pressure capped at
     ''' 0.4, with simple-span factors.
     ''' </summary>
-    Class LaggingAnalysisSettings
+    Public Class LaggingAnalysisSettings
         Public Const PressureMethod_California As Integer = 0
         Public Const PressureMethod_Full As Integer = 1
         Public Const PressureMethod_User As Integer = 2

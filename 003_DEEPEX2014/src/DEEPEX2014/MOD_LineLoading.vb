@@ -7,7 +7,7 @@ Imports MathNet.Numerics.LinearAlgebra.Factorization
 Imports MathNet.Numerics.FFT
 
 Namespace DEEPEX2014
-Module MOD_LineLoading
+Public Module MOD_LineLoading
 
     Public Class LinearLoad
 

@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Module MOD_LineLoads
+Public Module MOD_LineLoads
 
     Public Class LineLoad
 

@@ -1,7 +1,7 @@
 Imports System.Xml
 
 Namespace DEEPEX2014
-Module MOD_LineResults3d
+Public Module MOD_LineResults3d
     Public Class LineResults3d
         Public Shared ShowDXY As Boolean
         ''' <summary>

@@ -5,7 +5,7 @@ Imports System.Reflection
 Imports DEEPEX2014
 
 Namespace DEEPEX2014
-Module MOD_Localization
+Public Module MOD_Localization
     ''' <summary>
     ''' Translated texts of the current language, keyed by form name. SetCurrentLanguage replaces
     ''' the whole content; the Init routines only read it and do nothing for a form name with no

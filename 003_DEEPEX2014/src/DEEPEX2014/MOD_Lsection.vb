@@ -1,6 +1,6 @@
 Imports DEEPEX2014.MOD_PILE_DEEPFND
 Namespace DEEPEX2014
-Module MOD_Lsection
+Public Module MOD_Lsection
     Public Class Lsection
         Public Li As Single = 0
         Public Lf As Single

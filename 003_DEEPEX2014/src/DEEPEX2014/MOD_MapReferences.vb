@@ -6,7 +6,7 @@ Imports System.Net
 Imports System.Drawing.Drawing2D
 
 Namespace DEEPEX2014
-Module MOD_MapReferences
+Public Module MOD_MapReferences
     Public Class MapReference
 
         Public Shared MapImageFileName As String = "tempMap.png"

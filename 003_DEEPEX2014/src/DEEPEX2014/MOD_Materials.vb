@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Module MOD_Materials
+Public Module MOD_Materials
     ''' <summary>
     ''' One material of any kind; Type decides what Fb, Fv, Ft and TH mean. Ft, Fut, Fta and TH are
     ''' parallel arrays, one entry per thickness range. The writers, the unit conversion, the copy

@@ -3,7 +3,7 @@ Imports Clipper2Lib
 Imports GeometryLibNet
 Imports Newtonsoft.Json.Linq
 Namespace DEEPEX2014
-Module MOD_MeshZone
+Public Module MOD_MeshZone
     Public Class MeshZone
         Public Name As String
         Public PT As List(Of Dpoint)

@@ -2,7 +2,7 @@ Imports Elegant.Ui
 Imports DeepEx
 
 Namespace DEEPEX2014
-Partial Module MOD_MicroTunnelHYDcalculator
+Partial Public Module MOD_MicroTunnelHYDcalculator
 
     Public Class HYDfractureViewResults
 

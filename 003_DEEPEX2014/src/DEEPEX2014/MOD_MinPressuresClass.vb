@@ -2,7 +2,7 @@ Imports System.Math
 Imports System.Xml
 
 Namespace DEEPEX2014
-Module MOD_MinPressuresClass
+Public Module MOD_MinPressuresClass
 
     ''' <summary>
     ''' Minimum driving-pressure settings for one stage, with text and XML persistence and report

@@ -2,7 +2,7 @@ Imports System.Math
 Imports DEEPEX2014.MOD_DesignSectionClass
 
 Namespace DEEPEX2014
-Module MOD_ModelOptimizer
+Public Module MOD_ModelOptimizer
 
     ''' <summary>
     ''' Passes the slot index from PerformMultiThreadIterations to the worker thread started next;

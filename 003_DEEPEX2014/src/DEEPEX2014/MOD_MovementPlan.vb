@@ -7,7 +7,7 @@ Imports ValriLix.CoordinatesOperations
 Imports ValriLix.Dtm
 Imports ValriLix.Entities
 Namespace DEEPEX2014
-Module MOD_MovementPlan
+Public Module MOD_MovementPlan
 #Region "Main"
     Public Class MovementPlanMap
         Public ItemType As Int32

@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Partial Module MOD_NewDrawingFunctions
+Partial Public Module MOD_NewDrawingFunctions
 
 
     ''' <summary>

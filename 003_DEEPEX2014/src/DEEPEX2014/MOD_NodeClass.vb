@@ -4,7 +4,7 @@ Imports DeepEx2014.MOD_NodeClass
 Imports Networker
 
 Namespace DEEPEX2014
-Module MOD_NodeClass
+Public Module MOD_NodeClass
     ''' <summary>
     ''' Point in 3D with a name, a string TAG, an INDEX into the NN list and a surface flag; TAG is
     ''' the identity the lookups below use, not X, Y, Z.

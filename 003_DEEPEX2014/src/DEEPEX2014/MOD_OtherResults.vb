@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Module MOD_OtherResults
+Public Module MOD_OtherResults
 
     Public Class OtherDeepEXresults
         Public FootPileRes As List(Of FootingPileResults) = New List(Of FootingPileResults)

@@ -50,7 +50,7 @@ End Namespace
 
 
 Namespace DEEPEX2014
-Module MOD_PrescribedConditions
+Public Module MOD_PrescribedConditions
 
 
     ''' <summary>

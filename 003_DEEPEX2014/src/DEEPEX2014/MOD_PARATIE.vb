@@ -2,7 +2,7 @@ Imports System.Math
 Imports GeometryLibNet
 
 Namespace DEEPEX2014
-Partial Module MOD_PARATIE
+Partial Public Module MOD_PARATIE
     Public PARATIE_FileLocation As String = "C:\Program Files\CeAS\Paratie6.2\wgen.exe"
     Public PARATIE_FOLDER_LEG As String = "C:\Program Files\CeAS\Paratie6.2\"
     Public PARATIE_FOLDER_NLP As String

@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Module MOD_PILE_DEEPFND
+Public Module MOD_PILE_DEEPFND
     Public OpenSeesDIR As String
     Public Const PILETYPE_HELICAL = -1
     Public Const PILETYPE_ALL = 0

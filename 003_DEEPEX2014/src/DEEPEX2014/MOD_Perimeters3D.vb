@@ -8,7 +8,7 @@ Imports DEEPEX2014.CalnotoCad
 Imports System.Drawing.Drawing2D
 Imports System.Drawing
 Namespace DEEPEX2014
-Module MOD_Perimeters3D
+Public Module MOD_Perimeters3D
 #Region "PERIMETER 3D"
 
     Public Class LineSegment

@@ -239,7 +239,7 @@ Partial Module MOD_PileCapResults
         End Function
     End Class
 
-    Partial Friend Class SoilmeshResults
+    Partial Public Class SoilmeshResults
         Public soilNodes As New List(Of NodeBRAIS)
         Public soilbricks As New List(Of Brick)
         Public Dxmax As Double

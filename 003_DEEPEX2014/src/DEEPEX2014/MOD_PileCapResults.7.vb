@@ -2,7 +2,7 @@ Imports DEEPEX2014.MOD_3D_Project
 
 Namespace DEEPEX2014
 Partial Module MOD_PileCapResults
-    Friend Partial Class SoilmeshResults
+    Public Partial Class SoilmeshResults
 
         ''' <summary>
         ''' Builds the deformed soil mesh for display. Each node is drawn at its own position,

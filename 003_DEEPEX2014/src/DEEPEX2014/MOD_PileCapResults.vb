@@ -5,7 +5,7 @@ Imports DEEPEX2014.MOD_UnitsSummary
 Imports DEEPEX2014.MOD_XmlResults
 
 Namespace DEEPEX2014
-Partial Module MOD_PileCapResults
+Partial Public Module MOD_PileCapResults
 
 
     Partial Public Class PileCapResults

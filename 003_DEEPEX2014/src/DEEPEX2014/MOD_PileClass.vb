@@ -2,11 +2,9 @@ Imports MathNet.Numerics.LinearAlgebra
 Imports System.Math
 
 Namespace DEEPEX2014
-Partial Module MOD_PileClass
+Partial Public Module MOD_PileClass
 
     Partial Public Class Pile
-        Public MyPile As MOD_PILE_DEEPFND.Helical_Pile
-        Public MyRes As MOD_HelicalPileResults.HelicalPileResults
 
         Public Sub DrawCapacity(ByRef g As System.Drawing.Graphics, ByVal MyTB As MOD_Helical.Helical_Anchor, ByVal MyStage As Integer, ByVal Xo As Integer, ByVal Yo As Integer, ByRef MyG As MODgraphs.GraphSetting, ByVal MyI As MODprojectInfo.ProjectInformation, ByRef ShowTransparentB As Boolean, ByRef TranLevel As Integer, ByRef ShowStressCheckB As Boolean, ByRef MyFont As System.Drawing.Font, ByRef SCLdraw As Double, ByRef DS As MOD_DesignSectionClass.DesignSection, ByRef Show_ResultTensionB As Boolean, ByRef Show_ResultCylinderB As Boolean, ByRef Show_ResultPlatesB As Boolean, ByRef OptShowCapOnlyFailureModeB As Boolean, ByRef OptShowAllFailureModesB As Boolean)
             Dim CapTxt As String

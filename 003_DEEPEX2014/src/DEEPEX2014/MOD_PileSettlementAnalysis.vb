@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Partial Module MOD_PileSettlementAnalysis
+Partial Public Module MOD_PileSettlementAnalysis
 
     ''' <summary>
     ''' Module-level flag shared by every calculator. When False, the per-stage lateral runs are

@@ -1,7 +1,7 @@
 Imports DEEPEX2014.MOD_PILE_DEEPFND
 Imports DEEPEX2014.MODprojectInfo
 Namespace DEEPEX2014
-Module MOD_PileStrFactors
+Public Module MOD_PileStrFactors
     Public PileSTRCodes As New List(Of PileResistanceSTR)
     ''' <summary>
     ''' Refills P with the standard code list. The instance created here only serves to call

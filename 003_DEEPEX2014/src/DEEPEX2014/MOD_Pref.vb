@@ -1,7 +1,7 @@
 Imports System.Xml
 
 Namespace DEEPEX2014
-Module MOD_Pref
+Public Module MOD_Pref
 
 #Region "Class Pref"
     ''' <summary>

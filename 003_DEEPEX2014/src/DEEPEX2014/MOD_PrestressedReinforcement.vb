@@ -5,10 +5,10 @@ Namespace DEEPEX2014
 ''' <summary>
 ''' Shared list of strand types. SetDefault replaces its whole content.
 ''' </summary>
-Module MOD_PrestressedReinforcement
+Public Module MOD_PrestressedReinforcement
     Public PrestressedReinforcements As New List(Of PrestressedReinforcement)
 
-    Class PrestressedReinforcement
+    Public Class PrestressedReinforcement
         Public R As Rebar
         Public Pu As Double
         Public E As Double

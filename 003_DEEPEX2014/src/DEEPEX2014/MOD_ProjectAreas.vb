@@ -2,7 +2,7 @@ Imports System.Text
 Imports System.Xml
 
 Namespace DEEPEX2014
-Module MOD_ProjectAreas
+Public Module MOD_ProjectAreas
     ''' <summary>
     ''' Returns Nothing when the list is Nothing or no area is hit. Otherwise it returns the indexes
     ''' of every area under the point, in list order. Overlapping areas are all selected.

@@ -1,7 +1,7 @@
 Imports System.Xml
 
 Namespace DEEPEX2014
-Partial Module MOD_ProjectManagement
+Partial Public Module MOD_ProjectManagement
 
 
     ''' <summary>

@@ -1,7 +1,7 @@
 Imports System.Collections.Generic
 
 Namespace DEEPEX2014
-Partial Module MOD_PyPile
+Partial Public Module MOD_PyPile
     Public Class Pilegroup
         Public Pypiles As New List(Of PyPile)
         Public slab As New PilegroupSlab

@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Module MOD_QuayWallOptions
+Public Module MOD_QuayWallOptions
 
 #Region "CLASSES"
 

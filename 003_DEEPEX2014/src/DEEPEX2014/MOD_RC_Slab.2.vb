@@ -18,16 +18,13 @@ Partial Module MOD_RC_Slab
         Public X_Edges As Integer
         Public Y_Edges As Integer
         Public MainDirection As Integer
-        Public MyPoly As classPolygonSlice             ' slice of the shell
         Public Sections() As Slab_Section
-        Public Points() As Node3D             'vertex of the slab
         Public DetailSec() As ConcreteDetailedSection   'detailsection
         Public Mx() As Double  'left / center/ right momentum along x  (for a 3xN slab ) for 2xN slabs only Mx(0) is important
         Public Myy() As Double ' left/center/right momentum along y
         Public Vx() As Double ' shear along x left center right (for a 3 xdirection)
         Public Vy() As Double  'shear along y left center right
         Public Slab_Reinf() As Slab_Reinforcement 'description of the rebar placed on the slabs
-        Public IsCalculated As Boolean
         Public Sub ReadSlabXML(ByRef xL As XmlNode)
             Dim myV As XmlNode
             Dim kk, N As Integer

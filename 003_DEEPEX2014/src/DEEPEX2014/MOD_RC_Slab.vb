@@ -1,7 +1,7 @@
 Imports DeepEx2014.MOD_Concrete
 
 Namespace DEEPEX2014
-Partial Module MOD_RC_Slab
+Partial Public Module MOD_RC_Slab
 
     Public SlabReinforcementDescritions() As String
 

@@ -20,7 +20,7 @@ Imports DEEPEX2014.MOD_Materials
 Imports DEEPEX2014.Reports
 
 Namespace DEEPEX2014
-Partial Module MOD_RCsolver_Calculations
+Partial Public Module MOD_RCsolver_Calculations
     Public Const btn_view_top As Integer = 0, btn_view_side As Integer = 1, btn_view_front As Integer = 2, btn_view_All As Integer = 3, btn_view_Conc As Integer = 4, btn_view_Reinf As Integer = 5, btn_view_Axis As Integer = 6, btn_view_Outline As Integer = 7, btn_view_Moment As Integer = 8, btn_view_Shear As Integer = 9, btn_view_AxialForce As Integer = 10
     Public MyRCsolver As New RCsolver
 

@@ -24,8 +24,6 @@ Partial Module MOD_RT_WALL
         Public x() As Double
         Public y() As Double
         'REBARS
-        Public RebarSets As List(Of ReinforcementSet)
-        Public REB_Shrink As Rebar
         Public REB_ShrinkAS As Double
         Public iTopL, iTopR, IboTR, iKey1, iKey2 As Integer        'RT WALL POINT INDEX FOR REBAR PLACEMENT
         '
@@ -44,35 +42,25 @@ Partial Module MOD_RT_WALL
         Public Sact As Double
         '
         Public useUserPTS As Boolean
-        Public UserPT As List(Of ModMain.Dpoint)
         Public GeneralType As Integer
 
 
         'new as per 6.3.2022 20.27
-        Public Piles As List(Of FootingPile)
         Public PilesAreFixed As Boolean
 
         Public AbutmentWidth As Double    'abutment width of the quay, used to find vertique =1meter to find P water between soil at extemity
-        Public InfillZones As List(Of MOD_QuayWallOptions.InfillZone)
 
         'used in quay walls only
-        Public Quay_Nx, Quay_Ny As Integer
-        Public Quay_TwallExternal, Quay_TwallInternal As Double
-        Public Quay_Tceiling, Quay_Tfloor As Double
         '
         'new as per 8.112021
         'top cap geometry
         Public UseCap As Boolean
-        Public h1_cap, h2_cap, L1_cap, L2_cap As Double 'cap length and heights x+: (stem on left) and x- : (stem on right)
         'cope portion at back of cap to recess ancor at back of cap
         Public CopeTop As Boolean 'if true cope is used
         Public Hcope As Double
-        Public AngleCope As Double
         'added as per 28.7.2022
-        Public Blocks As List(Of MOD_SegmentalBlock.SegmentalBlock)
 
 
-        Public Galleries As List(Of DrainageGallery)
         ''' <summary>
         ''' Unknown element names are skipped. A field whose element is absent keeps its current
         ''' value, so reading into a used instance can mix old and new data. CInt/CDbl/CBool convert

@@ -12,7 +12,7 @@ Imports DEEPEX2014.MOD_SoilRLline
 
 Namespace DEEPEX2014
 
-Partial Module MOD_RT_WALL
+Partial Public Module MOD_RT_WALL
 
 
 

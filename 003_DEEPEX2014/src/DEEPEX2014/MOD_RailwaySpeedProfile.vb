@@ -1,7 +1,7 @@
 Imports System.Xml
 
 Namespace DEEPEX2014
-Module MOD_RailwaySpeedProfile
+Public Module MOD_RailwaySpeedProfile
     Public Class RailwaySpeedProfile
 
         Public Name As String

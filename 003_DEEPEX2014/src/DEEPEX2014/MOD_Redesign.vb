@@ -1,7 +1,7 @@
 Imports System.Xml
 
 Namespace DEEPEX2014
-Module MOD_Redesign
+Public Module MOD_Redesign
 
 
     ''' <summary>

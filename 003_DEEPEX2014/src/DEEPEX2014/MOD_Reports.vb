@@ -1,6 +1,6 @@
 Namespace DEEPEX2014
 
-Module MOD_Reports
+Public Module MOD_Reports
     Public PrintingIsDone As Boolean = False
     'indices to continue a print
     Public CurrentPage As Integer = 0

@@ -6,7 +6,7 @@ Imports GMap.NET.WindowsForms
 Imports System.Drawing.Drawing2D
 
 Namespace DEEPEX2014
-Module MOD_RoutingCalculator
+Public Module MOD_RoutingCalculator
     Public Class RoutingCalculator
         Public UseLimitingDistance As Boolean = True
         Public LimitingDistance As Double = 2500

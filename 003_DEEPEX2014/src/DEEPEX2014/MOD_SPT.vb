@@ -1,7 +1,7 @@
 Imports System.Xml
 
 Namespace DEEPEX2014
-Module MOD_SPT
+Public Module MOD_SPT
     Public SPT_Analysis_Settings As SPT_Bearing_Analysis
 
 

@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Module MOD_ScratchWriter
+Public Module MOD_ScratchWriter
     Public AppLog As New ScratchWriter(68)
     ''' <summary>
     ''' Writes plain-text logs through the legacy Visual Basic file-number API. Each instance uses

@@ -3,7 +3,7 @@ Imports System.Math
 Imports System.Text
 
 Namespace DEEPEX2014
-Module MOD_SegmentalBlock
+Public Module MOD_SegmentalBlock
     Public Structure SegmentalCope
         Dim HasCope As Boolean
         Dim h1 As Double

@@ -1,13 +1,11 @@
 Option Explicit On
 Namespace DEEPEX2014
-Partial Module MOD_SegmentalLining
+Partial Public Module MOD_SegmentalLining
 
     Partial Public Class TunnelRingTemplate
         'In general tunnel rings are revovled along the x-axis
-        Public NAME As String
         Public TAG As String
         'the positioned segments in the ring
-        Public SEGS As List(Of SegmentalLiningPositioned)
 
         Public T As Double 'ring template thickness
         Public Length As Double 'ring template depth / axial length
@@ -21,17 +19,9 @@ Partial Module MOD_SegmentalLining
 
         Public D As Double 'ring diameter
         Public RADIUS_TYPE As Integer 'r is external, internal or center
-        Public MinOffsetDeg As Double
-        Public MinTurnRadius As Double
-        Public SpecifyBolts As Boolean
-        Public MyBolt As MOD_Bolts.Bolt
-        Public NoBolts As Integer
-        Public MaxGasketDeformation As Double
-        Public GASKET_TAG As String
         'the bolt angle and the offset angle add up to the
         'bolt angle between curved-curved faces, or half the bolt angle on a
         'straight face
-        Public BoltAngleDEG As Double  'i.e. the angle btw bolts or the angle btw bolt and a joint between curved segments
 
         Public Sub ReadXML(ByRef wn As Xml.XmlNodeList)
 

@@ -1,7 +1,7 @@
 Imports System.Xml
 Imports DEEPEX2014.MOD_TiltMeter
 Namespace DEEPEX2014
-Module MOD_SensorConnectorDS
+Public Module MOD_SensorConnectorDS
     Public Class SensorConnectorDS
         Public Connectors As List(Of SensorConnector2D_Simple)
 

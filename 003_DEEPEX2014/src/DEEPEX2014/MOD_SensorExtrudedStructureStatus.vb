@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Module MOD_SensorExtrudedStructureStatus
+Public Module MOD_SensorExtrudedStructureStatus
 
 
     ''' <summary>

@@ -21,7 +21,7 @@ Imports DEEPEX2014.Mod_Math
 Namespace DEEPEX2014
 
 
-Module MOD_SensorSupportCalculator
+Public Module MOD_SensorSupportCalculator
     ''' <summary>
     ''' Turns each sensor-to-support link into capacities and utilisation ratios, using the design
     ''' force read from the sensors on the given date.

@@ -1,7 +1,7 @@
 Option Explicit On
 Imports DeepExLink
 Namespace DEEPEX2014
-Module MOD_Sensors_To_Supports
+Public Module MOD_Sensors_To_Supports
     Public Class SensorToSupportConnector
         Public TYPE As Integer
         Public Const TYPE_ANCHOR As Integer = 0

@@ -4,7 +4,7 @@ Imports ValriLix.Dtm
 Imports ValriLix.Entities
 
 Namespace DEEPEX2014
-Module MOD_SettlementSegment
+Public Module MOD_SettlementSegment
 
     Public LsTempIndex As Integer
     Public InitTunnelPTS As List(Of SettlementPoint)

@@ -1,7 +1,7 @@
 Imports System.Xml
 
 Namespace DEEPEX2014
-Module MOD_SheetPileCorrosion
+Public Module MOD_SheetPileCorrosion
     ''' <summary>
     ''' Corrosion settings for one wall, with routines that reduce steel section properties for the
     ''' loss at an elevation and write each step to the calculation report.

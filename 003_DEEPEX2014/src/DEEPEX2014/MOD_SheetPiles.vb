@@ -1,7 +1,7 @@
 Imports System.Xml
 
 Namespace DEEPEX2014
-Module MOD_SheetPiles
+Public Module MOD_SheetPiles
     ''' <summary>
     ''' One catalogue sheet-pile section. A, Ixx and Sxx are per unit length of wall:
     ''' Transfer_Sheet_To_Beam multiplies them by Lz, and SheetPilePlasticSectionModulus by b /

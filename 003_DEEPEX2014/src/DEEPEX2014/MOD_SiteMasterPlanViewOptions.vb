@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Module MOD_SiteMasterPlanViewOptions
+Public Module MOD_SiteMasterPlanViewOptions
     ''' <summary>
     ''' Display toggles for the site plan view. The three tag lists start empty, not Nothing, so
     ''' callers can add to them directly.

@@ -8,7 +8,7 @@ Imports DEEPEX2014.MOD_ConcreteSections
 Imports Clipper2Lib
 
 Namespace DEEPEX2014
-    Module MOD_SlabStrip
+    Public Module MOD_SlabStrip
 
 
         ''' <summary>

@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Module MOD_Slabs
+Public Module MOD_Slabs
     '   Structure Modifications
     '   14X
     '   3.0  02/04/2018

@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Module MOD_Slabs3D
+Public Module MOD_Slabs3D
 
     ''' <summary>
     ''' An index out of range is ignored silently.

@@ -1,7 +1,7 @@
 Imports DeepEx2014
 
 Namespace DEEPEX2014
-Partial Module MOD_SlopeActivePassive
+Partial Public Module MOD_SlopeActivePassive
 
     ''' <summary>
     ''' Marks the active and passive pressure results of every stage as not calculated, on the left

@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Module MOD_SlopeStabilityStage
+Public Module MOD_SlopeStabilityStage
     ''' <summary>
     ''' Settings for one construction stage; a list holds at most one entry per stage only if
     ''' callers keep it so, since lookups return the first match.

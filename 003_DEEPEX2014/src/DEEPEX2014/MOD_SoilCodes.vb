@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Partial Module MOD_SoilCodes
+Partial Public Module MOD_SoilCodes
     ''' <summary>
     ''' The ids run without gaps from 0 to 76 and are grouped by design code. A new combination
     ''' should take the next free number so existing values keep their meaning.
@@ -14,7 +14,6 @@ Partial Module MOD_SoilCodes
     Public Const AASHTO_2010_ExtremeEventII = 7
     Public Const AASHTO_2010_ServiceI = 8
     Public Const AASHTO_2010_ServiceII = 9
-    Public Const AASHTO_2010_FatigueI = 12
     Public Const AASHTO_2010_FatigueII = 13
     Public Const AREMA_GROUP_I = 25
     Public Const AREMA_GROUP_II = 27
@@ -59,7 +58,6 @@ Partial Module MOD_SoilCodes
     Public Const CALTRANS_2019_CONSTRUCTION_I = 71
     Public Const USACE_EM_1110_2_2014_R3B = 72
     Public Const USACE_EM_1110_2_2014_R4 = 73
-    Public Const USACE_EM_1110_2_2014_I2 = 74
     Public Const USACE_EM_1110_2_2014_C1B = 75
     Public Const USACE_EM_1110_2_2014_C5 = 76
 

@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Module MOD_SoilReinforcement
+Public Module MOD_SoilReinforcement
 
     ''' <summary>
     ''' Appends a reinforcement from (X1, Z1) to (X2, Z2). It is active from stage MyN through the

@@ -1,7 +1,7 @@
 Imports System.Xml
 
 Namespace DEEPEX2014
-Module MOD_SoilZone
+Public Module MOD_SoilZone
     Public Class SoilZone
         Public Name As String
         Public PT As New List(Of ModMain.Dpoint)

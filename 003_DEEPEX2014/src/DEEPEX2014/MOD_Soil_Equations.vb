@@ -2,7 +2,7 @@ Imports System.Xml
 
 
 Namespace DEEPEX2014
-Module MOD_Soil_Equations
+Public Module MOD_Soil_Equations
     Public Class Soil_Equations
         ''' <summary>
         ''' Holds one of the SoilFrictionSPT_ codes below.

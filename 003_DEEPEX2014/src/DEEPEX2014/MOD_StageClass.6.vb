@@ -443,7 +443,7 @@ Partial Module MOD_StageClass
         '-------------------------------------------------------------------------------------------------------------------
         Function ReturnTiebackSTRfactor(ByRef IsPermanent As Boolean, ByVal c As Steel_Code, ByRef TYPE_STEEL_PROFILE As Integer, ByRef Fy As Double, ByRef MyI As MODprojectInfo.ProjectInformation) As Double
             Dim BB As Double
-            Dim Profile As SteelSectionALFAstress
+            Dim Profile As Steel_AllowableTensionProfile
             ' Any mode not listed here returns 0.
             Select Case TiebackSTRmode
                 ' Mode 0 returns fixed factors: 0.5 for permanent ties and 0.6 otherwise.

@@ -4,7 +4,7 @@ Imports DEEPEX2014.ModMain
 Imports DEEPEX2014.MOD_Stages
 
 Namespace DEEPEX2014
-Partial Module MOD_StageClass
+Partial Public Module MOD_StageClass
 
     ''' <summary>
     ''' The four WallConditions constants are the values stored in Stage.WallConditions. Its default

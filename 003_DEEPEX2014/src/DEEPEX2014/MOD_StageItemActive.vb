@@ -1,7 +1,7 @@
 Imports System.Xml
 
 Namespace DEEPEX2014
-Module MOD_StageItemActive
+Public Module MOD_StageItemActive
     'contains current active state and other pieces of data
     Public Class ItemActiveStateManager
         ''' <summary>

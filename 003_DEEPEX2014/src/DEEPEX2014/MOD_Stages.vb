@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Partial Module MOD_Stages
+Partial Public Module MOD_Stages
     Public Const BASALFS_Equation_Standard As Integer = 0
     Public Const BASALFS_Equation_Prandtl_GB = 1
     Public Const BASALFS_Equation_Circular As Integer = 2

@@ -1,7 +1,7 @@
 Imports csmath
 
 Namespace DEEPEX2014
-Module MOD_SteelAllowableTensionFactors
+Public Module MOD_SteelAllowableTensionFactors
     Public Class Steel_AllowableTensionProfile
         Public Name As String
         Public MyProfiles As New List(Of SteelAllowableTprof)

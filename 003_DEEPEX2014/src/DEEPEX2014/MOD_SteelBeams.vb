@@ -2,7 +2,7 @@ Imports System.IO
 Imports DEEPEX2014.MOD_3D
 
 Namespace DEEPEX2014
-Partial Module MOD_SteelBeams
+Partial Public Module MOD_SteelBeams
 
     Public UseEUdesignations As Boolean
     Public Const SteelBeam_Type_Beam = 0

@@ -509,7 +509,7 @@ Partial Module MOD_SteelConnectionCalculator
         End Function
         Public Sub DesignASD(ByRef C As SteelConnection, ByRef RES As SteelConnectionResults, ByRef MyL As BeamLoad)
             ' RES.RES is cleared first so results from an earlier run do not carry over.
-            RES.RES.Clear()
+            RES.Clear()
             ASDEndPlateDesign(C, RES, MyL)
             ' Double web angles and WeldCheck exclude each other; exactly one of them runs.
             If C.UseDoubleWebAngles = True Then DesignDoubleWebAngles(C)

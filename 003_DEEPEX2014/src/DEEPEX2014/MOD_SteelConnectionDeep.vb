@@ -2,7 +2,7 @@ Imports DEEPEX2014
 Imports DEEPEX2014.MODprojectInfo
 
 Namespace DEEPEX2014
-Module MOD_SteelConnectionDeep
+Public Module MOD_SteelConnectionDeep
 
 
     ''' <summary>

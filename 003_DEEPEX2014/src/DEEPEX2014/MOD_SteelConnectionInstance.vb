@@ -7,7 +7,7 @@ Imports DeepEx2014.ModOptimizer
 Imports DeepEx2014.MODsectionOpt
 
 Namespace DEEPEX2014
-Partial Module MOD_SteelConnectionInstance
+Partial Public Module MOD_SteelConnectionInstance
     ''' <summary>
     ''' Shared setting for the module; nothing in these files reads it.
     ''' </summary>

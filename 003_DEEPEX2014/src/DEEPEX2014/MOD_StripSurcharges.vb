@@ -1,7 +1,7 @@
 Imports System.Xml
 
 Namespace DEEPEX2014
-Module MOD_StripSurcharges
+Public Module MOD_StripSurcharges
     Public Class Surcharge
         Public IsSurface As Boolean
         Public IsOnWall As Boolean

@@ -4,7 +4,7 @@ Imports System.Drawing
 Imports System.Xml
 
 Namespace DEEPEX2014
-Module MOD_StrutLengthPoint
+Public Module MOD_StrutLengthPoint
     Public Class StrutLengthPoint
         Public ID As String
         Public TAG As String

@@ -5,7 +5,7 @@ Imports System.Windows.Forms.VisualStyles.VisualStyleElement
 Imports System.Xml
 
 Namespace DEEPEX2014
-Module MOD_Struts
+Public Module MOD_Struts
     ''' <summary>
     ''' Strut is a Structure, so assignment and ByVal make copies. The routines here take it ByRef
     ''' to change the caller's strut.

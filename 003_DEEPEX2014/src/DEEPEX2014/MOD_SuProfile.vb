@@ -1,11 +1,11 @@
 Namespace DEEPEX2014
-Module MOD_SuProfile
+Public Module MOD_SuProfile
 
     ''' <summary>
     ''' PT is expected in descending elevation (top point first). ReturnValueAtElevation relies on
     ''' this order, and Sort establishes it.
     ''' </summary>
-    Class SuProfile
+    Public Class SuProfile
         Public SoilIndex As Integer = 0
         Public Name As String
         Public PT As New List(Of SuProfilePoint)

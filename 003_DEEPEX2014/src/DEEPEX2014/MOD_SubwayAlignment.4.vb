@@ -9,33 +9,15 @@ Partial Module MOD_SubwayAlignment
     ''' <remarks></remarks>
     Partial Public Class StationTemplate
         Public Name As String
-        Public Multiplier As Integer
-        Public Azimuth As Double
-        Public AngleFromX As Double
-        Public PointOfRef As MOD_RC_Slab.Node3D
-        Public Points As List(Of AlignmentNode)
-        Public Depth As Double
         Public EL_BASE As Double 'BASEPOINT ELEVATION
         Public GENERAL_SHAPE_TYPE As Integer
         Public width As Double
         Public Length As Double
         Public Radius As Double
-        Public ArcNumber As Integer
-        Public MyColor As System.Drawing.Color
         Public CONSTRUCTION_TYPE As Integer
         Public TUNNEL_SECTION_TAG As String
-        Public WALL_SECTION_TAG As String
-        Public WallEmbedUserRock As Double ' MRT WALLS USES ROCK EMBEDDED OR DEDUCTED TRHOUGH BOX OR OVERLAY
-        Public RelationToTunnelingWorks As Integer 'IF ABOVE OR BELOW OR SAME LEVEL
         Public SupportElMode As Integer
-        Public SupportELS As List(Of Double) '' IF SUPPORT DEPTHS ARE ELEVATION OR DEPTH BELOW GROUND OR BELOW TUNNEL
-        Public SupportDepths As List(Of Double)
-        Public ExcavateToCloseRock As Integer
 
-        Public TopElevation As Double
-        Public WaterElevation As Double
-        Public WallTypeMode As Integer
-        Public WallTypeUser As Integer
         Public LocationIsFixed As Boolean
         ''' <summary>
         ''' Each value is taken from element text by implicit conversion, so text that does not fit

@@ -2,7 +2,7 @@ Imports DeepExLinkCsharp
 Imports DEEPEX2014.MOD_VerticalProfile
 
 Namespace DEEPEX2014
-Partial Module MOD_SubwayAlignment
+Partial Public Module MOD_SubwayAlignment
 
     Public StationTemplates As List(Of StationTemplate)
 

@@ -3,7 +3,7 @@ Imports System.Text
 Imports DEEPEX2014.MOD_RC_Slab
 
 Namespace DEEPEX2014
-Module MOD_SubwayAlignmentOptimization
+Public Module MOD_SubwayAlignmentOptimization
     Public Class SubwayPositionOptimization
 
         Public TAG_SUBWAY_ALIGNMENT As String

@@ -6,7 +6,7 @@ Imports DEEPEX2014.MODprojectInfo
 Imports DEEPEX2014.MOD_Results
 
 Namespace DEEPEX2014
-Module MOD_SupportElementGroup
+Public Module MOD_SupportElementGroup
 
     'follow the concept os the MOD_SUBWAYALIGNMENT
 

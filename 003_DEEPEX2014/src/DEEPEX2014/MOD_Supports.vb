@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Partial Module MOD_Supports
+Partial Public Module MOD_Supports
     Public Const StrutSectionType_STEEL As Integer = 0
     Public Const StrutSectionType_HYD As Integer = 1
     Public Const StrutSectionType_TIMBER As Integer = 2

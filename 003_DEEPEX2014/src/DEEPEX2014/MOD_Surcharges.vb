@@ -1,6 +1,6 @@
 Imports DEEPEX2014
 Namespace DEEPEX2014
-Partial Module MOD_Surcharges
+Partial Public Module MOD_Surcharges
     Public Const ElasticityEquation_Default As Integer = 0                         'NO Elasticity defined
     Public Const ElasticityEquation_Boussinesq As Integer = 1         'I
 

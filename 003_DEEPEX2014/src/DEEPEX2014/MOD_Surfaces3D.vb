@@ -7,7 +7,7 @@ Imports DeepEx2014
 Imports DeepExLink
 
 Namespace DEEPEX2014
-Module MOD_Surfaces3D
+Public Module MOD_Surfaces3D
 
 #Region "CLASS"
     ''' <summary>

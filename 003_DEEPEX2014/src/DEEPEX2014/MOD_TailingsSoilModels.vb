@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Module MOD_TailingsSoilModels
+Public Module MOD_TailingsSoilModels
     ''' <summary>
     ''' Comprehensive tailings-specific soil modeling parameters
     ''' Based on critical state soil mechanics for mine tailings materials

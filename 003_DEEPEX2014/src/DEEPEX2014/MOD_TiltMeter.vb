@@ -8,7 +8,7 @@ Imports DEEPEX2014.DEST
 Imports DEEPEX2014.MOD_Dorheadwell.MODsc04_Dialogs
 
 Namespace DEEPEX2014
-Partial Module MOD_TiltMeter
+Partial Public Module MOD_TiltMeter
 
     ''' <summary>
     ''' One list is shared across the module. ReadConfigFile and ReadXMLlist replace its contents,

@@ -12,7 +12,7 @@ Namespace DEEPEX2014
 ''' Design-code setup and the timber pile and rectangular member checks, each writing its steps into
 ''' a MyXML_Result calculation report.
 ''' </summary>
-Module MOD_TimberDesign
+Public Module MOD_TimberDesign
     Public TimberCodes As New List(Of TimberDesignCode)
 
     ''' <summary>

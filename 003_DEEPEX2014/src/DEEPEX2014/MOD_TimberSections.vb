@@ -1,7 +1,7 @@
 Option Strict Off
 Imports System.Xml
 Namespace DEEPEX2014
-Module MOD_TimberSections
+Public Module MOD_TimberSections
     Public Class TimberSection
         Public Name As String
         Public SectionType As Integer = 1

@@ -1,7 +1,7 @@
 Imports System.Drawing
 
 Namespace DEEPEX2014
-Module MOD_ToeBaseWedge
+Public Module MOD_ToeBaseWedge
     ''' <summary>
     ''' Finds the lowest safety factor of a wedge at the wall toe and keeps its base line for
     ''' drawing.

@@ -3,7 +3,7 @@ Imports System.Math
 Imports System.Runtime.CompilerServices
 
 Namespace DEEPEX2014
-Module MOD_TopoPointConnector
+Public Module MOD_TopoPointConnector
 
 
     Public Class TopoPointConnectorDS

@@ -1,7 +1,7 @@
 Option Explicit On
 
 Namespace DEEPEX2014
-Module MOD_TopoPointReportTemplate
+Public Module MOD_TopoPointReportTemplate
 
 
     Public Class TopoPointReportTemplate

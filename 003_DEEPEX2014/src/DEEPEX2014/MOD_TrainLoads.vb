@@ -1,7 +1,7 @@
 Imports System.Xml
 
 Namespace DEEPEX2014
-Module MOD_TrainLoads
+Public Module MOD_TrainLoads
     'Contains information about railway loads
     Public Class TrainTrackLoad
         Public Name As String

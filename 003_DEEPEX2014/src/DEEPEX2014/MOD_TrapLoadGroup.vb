@@ -14,7 +14,7 @@ Imports DEEPEX2014.Mod_Math
 Imports DEEPEX2014.MOD_SoilCodes
 Imports DEEPEX2014.MODprojectInfo
 Namespace DEEPEX2014
-Module MOD_TrapLoadGroup
+Public Module MOD_TrapLoadGroup
     ''' <summary>
     ''' The index is the load Type code, so entries 0-26 must stay in this order. Codes above 26
     ''' have no text here.
@@ -56,7 +56,7 @@ Module MOD_TrapLoadGroup
     ''' indexes. Every stage edit below is applied to both lists so that their stage arrays stay
     ''' aligned.
     ''' </summary>
-    Class TrapLoadGroup
+    Public Class TrapLoadGroup
         Public myLoads As List(Of BasicLoadTrap) = New List(Of BasicLoadTrap)
         Public Combinations As List(Of BasicLoadTrap) = New List(Of BasicLoadTrap)
         Public alongPile As Boolean = True

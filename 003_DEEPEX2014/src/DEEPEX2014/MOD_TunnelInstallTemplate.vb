@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Module MOD_TunnelInstallTemplate
+Public Module MOD_TunnelInstallTemplate
 
     Public Class TunnelInstallTemplate
         Public Name As String

@@ -16,37 +16,21 @@ Partial Module MOD_Tunnels
         ''' </summary>
         Public Name As String, Tag As String
         Public x As Double, z As Double
-        Public Rinter As Double
         Public SectionTag As String
-        Public StageParam As List(Of TunnelInstanceStageProperties)
-        Public ConsolidationParam As List(Of TunnelInstanceStageProperties)
-        Public StiffnessParam As List(Of TunnelInstanceStageProperties)
 
-        Public Models As List(Of TunnelModelRegion)
 
-        Public WaterBoundaries As Integer
 
-        Public Rings As List(Of TunnelRing2D)
 
         Public TBM_PROFILE_TAG As String
 
         Public CalculateCrackWidths As Boolean
 
 
-        Public GasketOffsets As List(Of Double)
-        Public GasketRelaxationPercent As Double
-        Public GasketMaxDXSLS As Double
 
-        Public SpecifyTrackBaseRotation As Boolean
-        Public UserDefinedTrackBaseRotation As Double
 
-        Public Trains As List(Of TrainStageHolder)
 
-        Public FireOptions As List(Of TunnelFireOptions)
 
-        Public MinSegmentOffsetDX As Double
 
-        Public InternalLineLoads As List(Of TunnelInternalLoad)
 
         ''' <summary>
         ''' Only fire options and internal loads receive the inserted stage here. StageParam,

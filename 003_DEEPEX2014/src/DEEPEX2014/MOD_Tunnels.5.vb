@@ -2,9 +2,6 @@ Namespace DEEPEX2014
 Partial Module MOD_Tunnels
 
     Partial Public Class TunnelInstance
-        Public TunnelResults As List(Of TunnelSegmentResults)
-        Public calcSoilLoss As List(Of Double)
-        Public FlowRate As List(Of Double)
 
         ''' <summary>
         ''' Removes entries that repeat an earlier entry's stage (MyN) and ModelArea, keeping the

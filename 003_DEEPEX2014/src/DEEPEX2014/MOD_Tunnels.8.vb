@@ -14,7 +14,6 @@ Partial Module MOD_Tunnels
 		' the instance is referred to section tag
 		' Verificati in deep
 		' associate tunnel and results
-		Public JointResults As List(Of SegmentalJointResultHolder)
 
 		Public Function GenerateCrackWidthTable(ByVal OptConvertTomm As Boolean, ByRef DS As DS.DesignSection, ByRef res As TunnelSegmentResults) As String(,)
 			Try

@@ -9,7 +9,7 @@ Imports DEEPEX2014.MOD_3D_Project
 Imports DEEPEX2014.MOD_XmlResults
 
 Namespace DEEPEX2014
-Partial Module MOD_Tunnels
+Partial Public Module MOD_Tunnels
     ''' <summary>
     ''' Any other shape type falls through and leaves GenericSection as it was.
     ''' </summary>

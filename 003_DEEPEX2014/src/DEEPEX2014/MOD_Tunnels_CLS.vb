@@ -7,9 +7,7 @@ Partial Module MOD_Tunnels
 
 
     Partial Public Class ExtractionPerimeter
-        Public PER As PerimeterLine3D
         Public TAG As String
-        Public StageProperties As System.Collections.Generic.List(Of ItemStageProperties)
 
         ''' <summary>
         ''' Pressures scale with u.S and their gradients with u.g. Only the pressures are rounded,

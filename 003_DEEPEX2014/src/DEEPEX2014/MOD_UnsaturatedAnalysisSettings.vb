@@ -2,7 +2,7 @@ Imports DEEPEX2014.ModMain
 Imports System.Xml
 
 Namespace DEEPEX2014
-Module MOD_UnsaturatedAnalysisSettings
+Public Module MOD_UnsaturatedAnalysisSettings
 
     ''' <summary>
     ''' Settings for unsaturated soil analysis, with lengths, stresses and precipitation in the

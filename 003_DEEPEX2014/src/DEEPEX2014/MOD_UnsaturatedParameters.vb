@@ -5,7 +5,7 @@ Namespace DEEPEX2014
 ''' Module holding the unsaturated-soil parameter set. The class below is copied field by field in
 ''' Clone, WriteToXML and ReadFromXML, so a new field has to be added in all three.
 ''' </summary>
-Module MOD_UnsaturatedParameters
+Public Module MOD_UnsaturatedParameters
 
     Public Class UnsatParameters
         ' =================================================================

@@ -2,8 +2,8 @@ Imports DEEPEX2014.MOD_BuildingClassification
 Imports System.Xml
 
 Namespace DEEPEX2014
-Module MOD_UtilityDamageClassification
-    Class UtilityDamageClassification
+Public Module MOD_UtilityDamageClassification
+    Public Class UtilityDamageClassification
         Public Name As String
         Public TAG As String
         Public MAT_TYPE As Integer
@@ -891,7 +891,7 @@ NXT:
 
     End Class
 
-    Class UtilityDamageCost
+    Public Class UtilityDamageCost
         Public NAME As String
         Public TAG As String
         Public ReplacementCostPerUnitL As Double

@@ -20,7 +20,7 @@ Imports DEEPEX2014.MOD_XML
 Imports DEEPEX2014.MOD_EmbankmentTemplate
 
 Namespace DEEPEX2014
-Module MOD_UtilityLines
+Public Module MOD_UtilityLines
     ''' <summary>
     ''' This reads and writes a whole list of networks as one XML block rooted at UtilityFullData,
     ''' including the tag counters.

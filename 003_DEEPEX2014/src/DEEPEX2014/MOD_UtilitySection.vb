@@ -5,7 +5,7 @@ Imports DEEPEX2014.MOD_HDPE_MATERIALS
 Imports DEEPEX2014.MOD_DESIGNSECTIONCLASS
 
 Namespace DEEPEX2014
-Module MOD_UtilitySection
+Public Module MOD_UtilitySection
 
     Public Class UtilitySection
         Public TYPE As Integer = 0        '0 -> Steel Pipe    1-> HDPE Solid Wall    2 -> HDPE Corrugated Wall

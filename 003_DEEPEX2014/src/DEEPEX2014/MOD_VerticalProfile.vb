@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Module MOD_VerticalProfile
+Public Module MOD_VerticalProfile
     Public Class VerticalAlignmentCollection
         Public Name As String
         Public Segment As New List(Of VerticalAlignmentLine)

@@ -4,7 +4,7 @@ Option Explicit On
 Imports System.Collections.Generic
 
 Namespace DEEPEX2014
-Partial Module MOD_WaleBeams
+Partial Public Module MOD_WaleBeams
 
 
     Public WaleSupports As New List(Of WaleSupport)

@@ -1,7 +1,7 @@
 Imports DEEPEX2014.MODprojectInfo
 
 Namespace DEEPEX2014
-Module MOD_Wales
+Public Module MOD_Wales
 
     ''' <summary>
     ''' A wale section. Type 0 uses the steel beam BM, and type 1 uses the concrete section SL.

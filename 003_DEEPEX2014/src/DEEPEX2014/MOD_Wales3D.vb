@@ -7,7 +7,7 @@ Imports GeometryLibNet
 Imports Clipper2Lib
 
 Namespace DEEPEX2014
-Partial Module MOD_Wales3D
+Partial Public Module MOD_Wales3D
 
     ''' <summary>
     ''' H2 is ByRef, so a new object created here replaces the caller's Nothing. Fields not listed

@@ -5,7 +5,7 @@ Imports DEEPEX.ModMain
 Imports ElegantData
 Imports System.Drawing
 Namespace DEEPEX2014
-Partial Module MOD_WallElements
+Partial Public Module MOD_WallElements
 
 #Region "WALL_Elements class"
     ''' <summary>

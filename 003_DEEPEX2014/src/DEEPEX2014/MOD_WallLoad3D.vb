@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Module MOD_WallLoad3D
+Public Module MOD_WallLoad3D
     ''' <summary>
     ''' Area load tied to one wall segment, identified by its perimeter tag and its segment tag.
     ''' </summary>

@@ -11,7 +11,7 @@ Imports System.Drawing
 
 
 Namespace DEEPEX2014
-Partial Module MOD_WallPerimeters
+Partial Public Module MOD_WallPerimeters
 
 
     ''' <summary>

@@ -8,7 +8,7 @@ Imports Elegant.Ui
 
 
 Namespace DEEPEX2014
-Module MOD_WallResults
+Public Module MOD_WallResults
     ''' <summary>
     ''' Per-wall analysis results. Two-dimensional arrays are indexed (node, stage), with node 0 at
     ''' the top elevation RES.EL(0) and elevations descending.

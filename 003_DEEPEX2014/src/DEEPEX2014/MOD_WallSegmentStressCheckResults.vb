@@ -1,7 +1,7 @@
 Imports DEEPEX2014.MOD_WallTemplate
 
 Namespace DEEPEX2014
-Module MOD_WallSegmentStressCheckResults
+Public Module MOD_WallSegmentStressCheckResults
 
     ''' <summary>
     ''' Results for one wall segment, one WallBeamResults per pile or strip.

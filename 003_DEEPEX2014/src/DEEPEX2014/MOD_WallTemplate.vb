@@ -15,7 +15,7 @@ Namespace DEEPEX2014
 ''' Module holding the per-project wall instance and the per-wall beam results used by the envelope
 ''' and capacity checks.
 ''' </summary>
-Module MOD_WallTemplate
+Public Module MOD_WallTemplate
 
 
   ''' <summary>

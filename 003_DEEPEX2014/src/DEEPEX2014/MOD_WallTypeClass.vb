@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Module MOD_WallTypeClass
+Public Module MOD_WallTypeClass
 
 ''' <summary>
 ''' Catalogue indexed by the TYPE_ constants. It is Nothing until SetDefaultWallTypeClasses runs,

@@ -413,21 +413,10 @@ Public Sub Vcapacity_PlainPileWall(ByRef MyN As Integer, ByRef MyW As Wall, ByRe
     ''' Result structure containing intersection span information
     ''' </summary>
     Public Structure IntersectionSpanResult
-        Public DistanceBetweenFirstAndLast As Double        ' Total span distance from first to last intersection
-        Public FirstIntersectionX As Double                 ' X coordinate of first smaller pile intersection
-        Public LastIntersectionX As Double                  ' X coordinate of last smaller pile intersection
-        Public IntersectionPoints As Double()               ' Array of X coordinates where smaller piles intersect larger pile
-        Public MainPileSpacing As Double                    ' S - main pile spacing
-        Public NumberOfSecondaryPiles As Integer            ' Number of small piles between large piles
-        Public NumberOfIntersections As Integer             ' Number of distinct pile intersections
         ''' <summary>
         ''' Set only when two or more distinct crossing points exist. OverlapDepths lines up index
         ''' by index with IntersectionPoints, sorted by X.
         ''' </summary>
-        Public HasIntersections As Boolean                  ' True if any intersections were found
-        Public OverlapDepths As Double()                    ' Overlap depth at each intersection point
-        Public AverageOverlapDepth As Double                ' Average overlap depth across all intersections
-        Public MaxOverlapDepth As Double                    ' Maximum overlap depth
     End Structure
 
     ''' <summary>

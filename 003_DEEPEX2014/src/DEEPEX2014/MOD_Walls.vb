@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Partial Module MOD_Walls
+Partial Public Module MOD_Walls
     ''' <summary>
     ''' Any exception from the setup is swallowed, so the node array may be left partly adjusted.
     ''' </summary>

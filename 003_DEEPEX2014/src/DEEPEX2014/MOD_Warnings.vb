@@ -1,7 +1,7 @@
 Imports DEEPEX2014
 
 Namespace DEEPEX2014
-Partial Module MOD_Warnings
+Partial Public Module MOD_Warnings
 
 
     ''' <summary>

@@ -6,7 +6,7 @@ Imports Elegant.Ui
 Imports System.Xml
 Imports DeepEx2014.ModMain
 Namespace DEEPEX2014
-Partial Module MOD_WavePressures
+Partial Public Module MOD_WavePressures
     Public EnableQuayModule As Boolean = True
 
     Partial Public Class WaveAnalysisSettings
@@ -28,7 +28,6 @@ Partial Module MOD_WavePressures
         Public Const DesignMethod_Cuomo_2010 = 10
         Public Const DesignMethod_ASCE_7_16 = 11
         Public Const DesignMethod_ASCE_7_22 = 12
-        Public Const DesignMethod_WaveRunup = 13
         Public Const DesignMethod_Camfield = 15
 
         'seaward

@@ -1,7 +1,7 @@
 Imports System.Xml
 
 Namespace DEEPEX2014
-Module MOD_XmlResults
+Public Module MOD_XmlResults
 
     ''' <summary>
     ''' Holds one result block as row markup strings in MyRow, kept in the order they were added.

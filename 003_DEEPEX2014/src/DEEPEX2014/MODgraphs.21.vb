@@ -11,7 +11,7 @@ Partial Module MODgraphs
 
 #Region "GRAPHS"
 
-    Structure DataSeriesSettings
+    Public Structure DataSeriesSettings
         Dim Title As String
         Dim ShortTitle As String
         Dim MyPen As Pen
@@ -37,7 +37,7 @@ Partial Module MODgraphs
 
     End Structure
 
-    Structure GraphSetting
+    Public Structure GraphSetting
         Dim Xmax As Double
         Dim Xmin As Double
         Dim Ymax As Double

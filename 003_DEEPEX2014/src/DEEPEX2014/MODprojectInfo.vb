@@ -2,14 +2,14 @@ Option Explicit On
 Imports System.Drawing.Printing
 
 Namespace DEEPEX2014
-Module MODprojectInfo
+Public Module MODprojectInfo
 
     ''' <summary>
     ''' Title-block details plus unit labels, conversion factors and rounding for one unit system.
     ''' The text record keeps the six text fields, four extents, UnitSystem and five labels. XML
     ''' keeps the same minus the labels, which UnitSystem rebuilds.
     ''' </summary>
-    Structure ProjectInformation
+    Public Structure ProjectInformation
         Dim Name As String
         Dim Engineer As String
         Dim FileNumber As String

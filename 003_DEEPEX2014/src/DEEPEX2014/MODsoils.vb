@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Partial Module MODsoils
+Partial Public Module MODsoils
     ''' <summary>
     ''' Generates Enhanced Statistical soil parameters providing f95 percentile value.
     ''' Supports distribution-specific sampling,

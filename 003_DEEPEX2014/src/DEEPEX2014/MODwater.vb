@@ -5,7 +5,7 @@ Imports System.Drawing.Imaging
 Imports System.Drawing.Printing
 
 Namespace DEEPEX2014
-Partial Module MODwater
+Partial Public Module MODwater
 #Region "GROUND WATER FOR PROJECT"
 
     ''' <summary>

@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Partial Module ModBorings
+Partial Public Module ModBorings
 
     Public Nborings As Int32
 

@@ -6,7 +6,7 @@ Imports DEEPEX2014.MOD_Concrete
 Imports DEEPEX2014.MODgeneralTools
 
 Namespace DEEPEX2014
-Partial Module ModMain
+Partial Public Module ModMain
 
     Public VersionIsLimitedToLEMfixed As Boolean
 

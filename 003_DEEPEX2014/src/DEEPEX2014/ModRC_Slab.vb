@@ -410,7 +410,7 @@ Partial Module MOD_RC_Slab
     End Class
 End Module
 
-Module MOD_Spectrum
+Public Module MOD_Spectrum
 
     Public Class Spectrum
 

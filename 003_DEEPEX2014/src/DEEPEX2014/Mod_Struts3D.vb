@@ -13,7 +13,7 @@ Imports DEEPEX2014.MOD_3D_Project
 Imports Triangle
 
 Namespace DEEPEX2014
-    Partial Module MOD_Struts3D
+    Partial Public Module MOD_Struts3D
 #Region "Support3D_Functions"
 
         ''' <summary>

@@ -10,7 +10,7 @@ Partial Module Reports
         ''' PASSED
         ''' CR 25.0.9.1
         ''' </summary>
-        Public Shared Function EnvelopeGraphs(ByRef templ As Reports.ReportTemplate, ByVal dsIndex As Integer) As DevExpress.XtraReports.UI.XtraReport
+        Public Shared Function EnvelopeGraphs(ByRef templ As ReportTemplate, ByVal dsIndex As Integer) As DevExpress.XtraReports.UI.XtraReport
             ' Builds the envelope section: three result kinds (gt 0 to 2), each drawn first for
             ' the whole section and then once per wall. Any exception discards the partial report
             ' and returns Nothing, so callers must handle Nothing.
@@ -198,7 +198,7 @@ Partial Module Reports
         ''' Adds one settlement graph for each stage flagged IncludeInReport in Staging(0). Any
         ''' exception returns Nothing.
         ''' </summary>
-        Public Shared Function surfaceSettlements(ByRef templ As Reports.ReportTemplate, ByVal dsIndex As Integer) As DevExpress.XtraReports.UI.XtraReport
+        Public Shared Function surfaceSettlements(ByRef templ As ReportTemplate, ByVal dsIndex As Integer) As DevExpress.XtraReports.UI.XtraReport
             Try
                 Dim R As New Reports.XtraReportBuilder
                 Dim pF As String = MyProjectFilename
@@ -280,7 +280,7 @@ Partial Module Reports
         ''' Adds one Clough-method estimate per wall, always for stage 0. Any exception returns
         ''' Nothing.
         ''' </summary>
-        Public Shared Function CloughDXH_Basal(ByRef templ As Reports.ReportTemplate, ByVal dsIndex As Integer) As DevExpress.XtraReports.UI.XtraReport
+        Public Shared Function CloughDXH_Basal(ByRef templ As ReportTemplate, ByVal dsIndex As Integer) As DevExpress.XtraReports.UI.XtraReport
             Try
                 Dim R As New Reports.XtraReportBuilder
                 Dim pF As String = MyProjectFilename

@@ -9,9 +9,6 @@ Partial Module Reports
     ''' </summary>
     Partial Public Class XtraReportBuilder
 
-        Private report As DevExpress.XtraReports.UI.XtraReport
-        Private band As DevExpress.XtraReports.UI.ReportHeaderBand
-        Private keepTogether As DevExpress.XtraReports.UI.XRPanel
         ''' <summary> Current bottom y coordinate. Indicates the position for adding the next
         ''' element into the ReportBuilder.
         ''' </summary>
@@ -28,7 +25,6 @@ Partial Module Reports
 
 
 ''' <exclude />
-        Shared defaultFont As System.Drawing.Font
 
 
         ''' <summary>

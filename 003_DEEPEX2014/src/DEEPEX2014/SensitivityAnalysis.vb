@@ -26,7 +26,7 @@ Class SensitivityResults
         Wres.Clear()
     End Sub
 End Class
-Class SensitivityAnalysis
+Public Class SensitivityAnalysis
     Public DS As DesignSection
     Public dsindex As Integer
     Public boring As Boring

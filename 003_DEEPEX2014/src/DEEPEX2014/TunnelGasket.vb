@@ -2,7 +2,7 @@ Imports System.Xml
 Imports DEEPEX2014.ModMain
 
 Namespace DEEPEX2014
-Module MOD_TunnelGasket
+Public Module MOD_TunnelGasket
 
 #Region " TunnelGasket "
 

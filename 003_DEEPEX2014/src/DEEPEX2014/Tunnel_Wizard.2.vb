@@ -4,7 +4,7 @@ Namespace DEEPEX2014
 Partial Public Class Tunnel_Wizard
     Inherits System.Windows.Forms.Form
 
-    Dim returnTunnelInstanceModel As Boolean = False
+    Public returnTunnelInstanceModel As Boolean = False
     Dim HasInitialized As Boolean = False
 
     Friend Sub New(ByRef DS As DesignSection, Optional ByRef TIwizMode As Boolean = False)

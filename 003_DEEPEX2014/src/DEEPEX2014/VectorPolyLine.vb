@@ -257,7 +257,7 @@ Namespace DEEPEX2014
 
     End Class
 
-    Friend Class segmentLining
+    Public Class segmentLining
         Public name As String
         Public SectionId As Integer
         Public stg_Activity() As Boolean

@@ -61,7 +61,7 @@ Partial Class FRM_CPT
   ''' This stays False unless something sets it before closing, and then confirmed edits are
   ''' discarded.
   ''' </summary>
-  Dim GetvaluesB As Boolean = False
+  Public GetvaluesB As Boolean = False
 
   Sub New(ByRef xDoc As Xml.XmlDocument, ByRef node As Xml.XmlElement)
 

@@ -8,10 +8,6 @@ Namespace DEEPEX2014
 Partial Module MOD_Footings
 
     Partial Public Class Footing
-        Public SlabStrips As List(Of SlabStrip)
-        Public RAT_MAX_STR As Double
-        Public RAT_MAX_STR_MOMENT As Double
-        Public RAT_MAX_STR_SHEAR As Double
 
         ''' <summary>
         ''' Returns a 14-column table. Row 0 holds the headers, row 1 the critical values and row
@@ -392,7 +388,7 @@ Partial Module MOD_Footings
         End Function
     End Class
 End Module
-Module MOD_Loads
+Public Module MOD_Loads
     Public Structure BeamLoad
         Public P As Double
         Public Mx As Double

@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 
 
 Namespace DEEPEX2014
-Partial Module MOD_Footings
+Partial Public Module MOD_Footings
 
 
     Public Sub Draw_Footings(ByRef g As Graphics, ByRef FF As List(Of Footing), ByRef MyN As Integer, ByRef MyG As GraphSetting, ByVal Xo As Double, ByVal Yo As Double, ByRef MyI As ProjectInformation, ByRef DS As DesignSection, ByRef P3 As Project3D_Deep)

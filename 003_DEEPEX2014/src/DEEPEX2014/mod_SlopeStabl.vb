@@ -23,7 +23,7 @@ Imports DeepEx2014.MOD_DesignSectionClass
 Imports DeepEx2014.MOD_SmallStrainsFEBrick
 
 Namespace DEEPEX2014
-Partial Module MOD_SlopeStabl
+Partial Public Module MOD_SlopeStabl
     ''' <summary>
     ''' Centre search modes. 0 and 2 search a rectangular grid of centres, and 1, 3, 4 and 5 use a
     ''' single centre. 2 and 3 place the centre relative to the wall of stage 0, and the others take

@@ -6,7 +6,7 @@ Imports System.Drawing.Printing
 Imports DeepEx2014.MODprojectInfo
 
 Namespace DEEPEX2014
-Partial Module MODgraphs
+Partial Public Module MODgraphs
 
 	Sub DataSerriesSettingsToXML(ByRef wn As XmlWriter, ByRef D As DataSeriesSettings, _
 																			ByRef ID As String, ByRef GENNAME As String)

@@ -6,7 +6,7 @@ Namespace DEEPEX2014
     ''' Vertices live at indexes 1 to n. Index 0 is a spare slot that calcCentroid fills with a copy
     ''' of vertex n.
     ''' </summary>
-    Friend Class sPolygonCl
+    Public Class sPolygonCl
         Friend vertex As List(Of sNodeCl)
         Friend area As Double
         Friend centroid As sNodeCl

@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Module sgXCVlib
+Public Module sgXCVlib
     ''' <summary>
     ''' Holds the LINE and LWPOLYLINE entities of the last successful importDxfFile call. Both
     ''' arrays are filled from index 1, and slot 0 stays empty.

@@ -11,7 +11,7 @@ Imports DeepExLink.MOD_WallTemplate
 Imports YieldLink.ModMain
 
 Namespace DEEPEX2014
-Partial Friend Class systematicFEMmodel3D
+Partial Public Class systematicFEMmodel3D
     'This Class deals specifically with the creation of the strucutural members
     '    -for excavation modeling (plate elements, beam elements) in a 3D environment.
 

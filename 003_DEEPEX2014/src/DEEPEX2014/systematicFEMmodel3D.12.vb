@@ -1,5 +1,5 @@
 Namespace DEEPEX2014
-Partial Friend Class systematicFEMmodel3D
+Partial Public Class systematicFEMmodel3D
 
     '-------------------------------------------------------------------------------------------------------------------------------------------
 

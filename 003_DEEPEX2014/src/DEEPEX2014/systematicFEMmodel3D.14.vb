@@ -9,7 +9,7 @@ Imports OpenTK.Graphics.OpenGL
 Imports OpenTK.Input
 
 Namespace DEEPEX2014
-Partial Friend Class systematicFEMmodel3D
+Partial Public Class systematicFEMmodel3D
     ''' <summary>
     ''' Draws the soil and structural graphics built by update3DFEMpost, which should have run for
     ''' the same stage and result code.

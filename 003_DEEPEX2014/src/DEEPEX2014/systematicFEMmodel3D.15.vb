@@ -3,7 +3,7 @@ Imports MOD_3D_Project
 Imports System.ComponentModel
 Imports DeepExCloud.DB_Model.DB_Job3D
 Namespace DEEPEX2014
-Partial Friend Class systematicFEMmodel3D
+Partial Public Class systematicFEMmodel3D
 #Region "Data Members"
 #End Region
 

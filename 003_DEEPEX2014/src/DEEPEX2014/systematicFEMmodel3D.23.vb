@@ -8,7 +8,7 @@ Imports System.Collections.Generic
 Imports Networker
 
 Namespace DEEPEX2014
-Partial Friend Class systematicFEMmodel3D
+Partial Public Class systematicFEMmodel3D
 
 
 

@@ -3,7 +3,7 @@ Imports Newtonsoft.Json
 Imports DEEPEX2014.MOD_3D_Project
 
 Namespace DEEPEX2014
-Partial Friend Class systematicFEMmodel3D
+Partial Public Class systematicFEMmodel3D
 
     ''' <summary>
     ''' Links the lagging panels at one end of SEG to every wall segment joined at that end node. A

@@ -3,7 +3,7 @@ Imports DeepExMath
 Imports MathNet.Numerics
 Imports Clipper2Lib
 Namespace DEEPEX2014
-Partial Friend Class systematicFEMmodel3D
+Partial Public Class systematicFEMmodel3D
 
 
     Public Sub ImportWalers()

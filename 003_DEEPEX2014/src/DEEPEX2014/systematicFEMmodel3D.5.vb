@@ -4,7 +4,7 @@ Imports DEEPEX2014.SharedClass_OBJECTSxy
 Imports System.Collections.Concurrent
 
 Namespace DEEPEX2014
-Partial Friend Class systematicFEMmodel3D
+Partial Public Class systematicFEMmodel3D
 
     'INDICES
 

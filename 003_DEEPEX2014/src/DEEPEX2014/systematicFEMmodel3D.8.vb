@@ -7,7 +7,7 @@ Imports Deepex2014.MOD_FE_CylinderFunctions
 
 
 Namespace DEEPEX2014
-    Friend Partial Class systematicFEMmodel3D
+    Public Partial Class systematicFEMmodel3D
 
 
         ''' <summary>

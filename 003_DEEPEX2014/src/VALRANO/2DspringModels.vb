@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class NLtunnelOptions
     Public uniformStress As Boolean = True
     Public allowStressRelaxation As Boolean = False

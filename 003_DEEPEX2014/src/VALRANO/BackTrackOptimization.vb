@@ -1,5 +1,5 @@
 Imports System.IO
-Namespace VALRANO
+Namespace DEEPEX2014
 Class BackTrackOptimization
     Public DS As MOD_DesignSectionClass.DesignSection
     Public dsindex As Integer

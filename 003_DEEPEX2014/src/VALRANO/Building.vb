@@ -1,13 +1,13 @@
 Option Strict Off
 Option Explicit On
 Imports Clipper2Lib
-Imports VALRANO.MOD_Buildings
-Imports VALRANO.MOD_Footings
-Imports VALRANO.MOD_SoilLayers
+Imports DEEPEX2014.MOD_Buildings
+Imports DEEPEX2014.MOD_Footings
+Imports DEEPEX2014.MOD_SoilLayers
 Imports System.Net.Http.Headers
 Imports Newtonsoft.Json
 
-Namespace VALRANO
+Namespace DEEPEX2014
 
 
 Partial Module MOD_Buildings

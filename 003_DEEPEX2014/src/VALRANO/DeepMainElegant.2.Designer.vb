@@ -1,12 +1,9 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Class DeepMainElegant
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents TOG_Clough As Elegant.Ui.ToggleButton
     Friend WithEvents SPLT_Settlements As Elegant.Ui.SplitButton
     Friend WithEvents PopupMenu55 As Elegant.Ui.PopupMenu
-    Friend WithEvents TOG_Settle_Calc As Elegant.Ui.ToggleButton
-    Friend WithEvents TOG_CloughUseMod As Elegant.Ui.ToggleButton
     Friend WithEvents BTN_PerformBatchTestingWithSave As Elegant.Ui.Button
     Friend WithEvents BTN_BatchForm As Elegant.Ui.Button
     Friend WithEvents TOG_Zoom1to1 As Elegant.Ui.ToggleButton
@@ -17,12 +14,9 @@ Partial Class DeepMainElegant
     Friend WithEvents BTN_SCODES_GEN_EUR_DA1 As Elegant.Ui.Button
     Friend WithEvents Separator69 As Elegant.Ui.Separator
     Friend WithEvents Separator70 As Elegant.Ui.Separator
-    Friend WithEvents TXT_Tieback_FS_STR As Elegant.Ui.TextBox
     Friend WithEvents RibbonGroup_PileSettings As Elegant.Ui.RibbonGroup
     Friend WithEvents BTN_PileSettings As Elegant.Ui.Button
-    Friend WithEvents CHK_CalculateGEOaxial As Elegant.Ui.CheckBox
     Friend WithEvents Separator72 As Elegant.Ui.Separator
-    Friend WithEvents CHK_SoilNailTestQskin As Elegant.Ui.CheckBox
     Friend WithEvents LAB_SoilNailTestQskin As Elegant.Ui.Label
     Friend WithEvents ButtonGroupSlopeNailsQ As Elegant.Ui.ButtonGroup
     Friend WithEvents Panel10 As Elegant.Ui.Panel
@@ -34,21 +28,10 @@ Partial Class DeepMainElegant
     Friend WithEvents RibbonGroup27 As Elegant.Ui.RibbonGroup
     Friend WithEvents DRP_Supports As Elegant.Ui.DropDown
     Friend WithEvents PopupMenu56 As Elegant.Ui.PopupMenu
-    Friend WithEvents btnAddTieback3 As Elegant.Ui.ToggleButton
-    Friend WithEvents btnAddRaker2 As Elegant.Ui.ToggleButton
-    Friend WithEvents btnAddSlab2 As Elegant.Ui.ToggleButton
-    Friend WithEvents btnAddFixed2 As Elegant.Ui.ToggleButton
-    Friend WithEvents btnAddSpring2 As Elegant.Ui.ToggleButton
-    Friend WithEvents btnAddWalerSupport2 As Elegant.Ui.ToggleButton
     Friend WithEvents Separator43 As Elegant.Ui.Separator
-    Friend WithEvents btnDrawWalerBeam2 As Elegant.Ui.ToggleButton
-    Friend WithEvents btnAddHeelblock2 As Elegant.Ui.ToggleButton
-    Friend WithEvents btnAddStrut3 As Elegant.Ui.ToggleButton
     Friend WithEvents RibbonGroup31 As Elegant.Ui.RibbonGroup
     Friend WithEvents DRP_Loads As Elegant.Ui.DropDown
     Friend WithEvents PopupMenu57 As Elegant.Ui.PopupMenu
-    Friend WithEvents btnAddStripSurcharge2 As Elegant.Ui.ToggleButton
-    Friend WithEvents btnAddSurfaceLineLoad As Elegant.Ui.ToggleButton
 
 End Class
 End Namespace

@@ -1,26 +1,16 @@
 Option Explicit On
 Imports Elegant.Ui
-Imports VALRANO.MOD_Structures
-Imports VALRANO.MOD_3D_Project
-Imports VALRANO.MOD_Warnings
-Imports VALRANO.MOD_UNDO
-Imports VALRANO.MOD_DXFreader
+Imports DEEPEX2014.MOD_Structures
+Imports DEEPEX2014.MOD_3D_Project
+Imports DEEPEX2014.MOD_Warnings
+Imports DEEPEX2014.MOD_UNDO
+Imports DEEPEX2014.MOD_DXFreader
 Imports DeepExCloud
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public Class DeepMainElegant
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents RibbonGroupPanel_WallFriction As Elegant.Ui.RibbonGroup
-    Friend WithEvents RibbonDrop_Drive_FrictionMode2 As Elegant.Ui.DropDown
-    Friend WithEvents RibbonDrop_RES_FrictionMode2 As Elegant.Ui.DropDown
-    Friend WithEvents RTXT_Wall2_D As Elegant.Ui.TextBox
-    Friend WithEvents ListBoringDS As Elegant.Ui.ComboBox
-    Friend WithEvents RTXT_SurfaceEL_Center As Elegant.Ui.NumericUpDown
-    Friend WithEvents RTXT_Water_Center As Elegant.Ui.NumericUpDown
-    Friend WithEvents listMeasurementUnits As Elegant.Ui.ComboBox
-    Friend WithEvents btnEditWall2B As Elegant.Ui.SplitButton
-    Friend WithEvents MNU_UseRightWall As Elegant.Ui.SplitButton
 
     Private Sub listMeasurementUnits_SelectionChanged(sender As System.Object, e As System.EventArgs) Handles listMeasurementUnits.SelectedValueChanged
         If LangIsUpdating Then Exit Sub

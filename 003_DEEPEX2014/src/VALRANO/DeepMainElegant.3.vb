@@ -1,5 +1,5 @@
 Option Explicit On
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public Class DeepMainElegant
     Inherits Form
 
@@ -7,11 +7,6 @@ Partial Public Class DeepMainElegant
     ''' Ribbon controls for the friction and earth-pressure commands. Each handler writes the choice
     ''' to the model, relabels its drop-down from Tag plus the method name, and redraws.
     ''' </summary>
-    Friend WithEvents RibbonGroup_Conventional_Methods As Elegant.Ui.RibbonGroup
-    Friend WithEvents RibbonDrop_RES_FrictionMode As Elegant.Ui.DropDown
-    Friend WithEvents RibbonDrop_Wall2_D As Elegant.Ui.DropDown
-    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
-    Friend WithEvents RBTM_WALL2_D_Set As Elegant.Ui.Button
 
     ''' <summary>
     ''' Sets the wall friction type on every wall returned by GenerateWallListForSecondWall, then

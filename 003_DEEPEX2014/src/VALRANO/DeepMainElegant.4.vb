@@ -4,26 +4,11 @@ Imports DeepExLink
 Imports VBGeneral.WallGeneralDefinitions
 Imports VBGeneral.FloodSlopeSurchargeDefinitions
 Imports VBGeneral
-Namespace VALRANO
+Namespace DEEPEX2014
 
 Partial Public Class DeepMainElegant
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents CHK_UseWall As System.Windows.Forms.CheckedListBox
-    Friend WithEvents TREE_3D As System.Windows.Forms.TreeView
-    Friend WithEvents TOG_RESFEM_SOIL_NONE As Elegant.Ui.ToggleButton
-    Friend WithEvents TOG_LimitCantileverShear As Elegant.Ui.ToggleButton
-    Friend WithEvents CHK_UNDO_DISABLE As Elegant.Ui.CheckBox
-    Friend WithEvents TOG_FEMadjustWalers As Elegant.Ui.ToggleButton
-    Friend WithEvents TOG_FEM3D_VIEWMAXSCALES As Elegant.Ui.ToggleButton
-    Friend WithEvents TOG_DRAW_STRUT_SPLAY As Elegant.Ui.ToggleButton
-    Friend WithEvents TOG_ANCHOR3D_SHOW_INTERSECTED As Elegant.Ui.ToggleButton
-    Friend WithEvents TOG_ShowIntersectionCones As Elegant.Ui.ToggleButton
-    Friend WithEvents TOG_PILE_ABUT_MODE As Elegant.Ui.ToggleButton
-    Friend WithEvents TOG_FEM3D_DIS_EXTRUDE As Elegant.Ui.ToggleButton
-    Friend WithEvents TOG_HDD_RES_Pmax As Elegant.Ui.ToggleButton
-    Friend WithEvents TOG_HDD_RES_Ufluid As Elegant.Ui.ToggleButton
-    Friend WithEvents TOG_HDD_RES_Pallow As Elegant.Ui.ToggleButton
 
 
 #Region " Form Events"

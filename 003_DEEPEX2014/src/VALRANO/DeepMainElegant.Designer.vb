@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Class DeepMainElegant
     Inherits System.Windows.Forms.Form
 
@@ -10,27 +10,18 @@ Partial Class DeepMainElegant
     Friend WithEvents ButtonSaveAs_ As Elegant.Ui.Button
     Friend WithEvents SaveAsVersion2007_ As Elegant.Ui.Button
     Friend WithEvents SaveAsVersion2006_ As Elegant.Ui.Button
-    Friend WithEvents RibbonDrop_Drive As Elegant.Ui.SplitButton
-    Friend WithEvents RibbonDrop_Resist As Elegant.Ui.SplitButton
-    Friend WithEvents RibbonDrop_AnalysisType As Elegant.Ui.SplitButton
     Friend WithEvents ScreenTip1 As Elegant.Ui.ScreenTip
     Friend WithEvents RibbonGroup2 As Elegant.Ui.RibbonGroup
     Friend WithEvents BTN_ShowTransparent As Elegant.Ui.ToggleButton
-    Friend WithEvents Transparent_HScrollBar1 As Elegant.Ui.VerticalScrollBar
-    Friend WithEvents LABEL_SOILCODE As Elegant.Ui.Label
     Friend WithEvents RBTN_SCODES_EDIT As Elegant.Ui.SplitButton
     Friend WithEvents Panel3 As Elegant.Ui.Panel
-    Friend WithEvents RTXT_EQ_Ax As Elegant.Ui.NumericUpDown
-    Friend WithEvents RTXT_EQ_Az As Elegant.Ui.NumericUpDown
     Friend WithEvents Panel5 As Elegant.Ui.Panel
     Friend WithEvents RBTN_Results_GlobalEnv As Elegant.Ui.ToggleButton
     Friend WithEvents RBTN_Results_STR As Elegant.Ui.ToggleButton
     Friend WithEvents RBTN_Results_WaterNet As Elegant.Ui.ToggleButton
     Friend WithEvents RBTN_Results_Wlineload As Elegant.Ui.ToggleButton
-    Friend WithEvents LST_Sections As System.Windows.Forms.ListView
     Friend WithEvents SectionImages As System.Windows.Forms.ImageList
     Friend WithEvents RibbonGroupDiagrams As Elegant.Ui.RibbonGroup
-    Friend WithEvents RBTN_ShowDiagrams As Elegant.Ui.Button
     Friend WithEvents MNU_DIS_M_Gradient As Elegant.Ui.Button
     Friend WithEvents Panel9 As System.Windows.Forms.Panel
     Friend WithEvents Separator13 As Elegant.Ui.Separator
@@ -42,7 +33,6 @@ Partial Class DeepMainElegant
     Friend WithEvents TOG_RAT_Moment As Elegant.Ui.ToggleButton
     Friend WithEvents TOG_RAT_Shear As Elegant.Ui.ToggleButton
     Friend WithEvents ContextMenuExtenderProvider1 As Elegant.Ui.ContextMenuExtenderProvider
-    Friend WithEvents SPLT_Reports As Elegant.Ui.SplitButton
     Friend WithEvents PopupMenu30 As Elegant.Ui.PopupMenu
     Friend WithEvents BTN_REP_Options As Elegant.Ui.Button
     Friend WithEvents BTN_REP_PrintSummary As Elegant.Ui.Button

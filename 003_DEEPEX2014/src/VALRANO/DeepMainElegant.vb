@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public Class DeepMainElegant
     Inherits System.Windows.Forms.Form
 
@@ -6,40 +6,7 @@ Partial Public Class DeepMainElegant
     ''' Maps each design-section tab page to the form drawn on it. refreshViews looks up the
     ''' selected tab here.
     ''' </summary>
-    Public tabFormHash As Dictionary(Of TabPage, FormMainNew)
 
-    Friend WithEvents btnGRID As Elegant.Ui.ToggleButton
-    Friend WithEvents btnSNAP As Elegant.Ui.ToggleButton
-    Friend WithEvents ToolBarButton47N As Elegant.Ui.ToggleButton
-    Friend WithEvents ToolBarButton45NN As Elegant.Ui.ToggleButton
-    Friend WithEvents ToolBarButton46NN As Elegant.Ui.ToggleButton
-    Friend WithEvents ToolBarButton47NN As Elegant.Ui.ToggleButton
-    Friend WithEvents TLB_ShowAssumptions As Elegant.Ui.ToggleButton
-    Friend WithEvents Tool_Tieback As System.Windows.Forms.ToolStripButton
-    Friend WithEvents Tool_Strut As System.Windows.Forms.ToolStripButton
-    Friend WithEvents Tool_Raker As System.Windows.Forms.ToolStripButton
-    Friend WithEvents Tool_Slab As System.Windows.Forms.ToolStripButton
-    Friend WithEvents Tool_FixedSupport As System.Windows.Forms.ToolStripButton
-    Friend WithEvents Tool_Spring As System.Windows.Forms.ToolStripButton
-    Friend WithEvents Tool_Surcharge As System.Windows.Forms.ToolStripButton
-    Friend WithEvents Tool_PointLoad As System.Windows.Forms.ToolStripButton
-    Friend WithEvents Tool_AddWallSurcharge As System.Windows.Forms.ToolStripButton
-    Friend WithEvents Tool_AddWallLineLoad As System.Windows.Forms.ToolStripButton
-    Friend WithEvents Tool_DrawLine As System.Windows.Forms.ToolStripButton
-    Friend WithEvents Tool_Footing As System.Windows.Forms.ToolStripButton
-    Friend WithEvents Tool_AddBldg As System.Windows.Forms.ToolStripButton
-    Friend WithEvents Tool_AutoDesign As System.Windows.Forms.ToolStripButton
-    Friend WithEvents TREE_ALL As System.Windows.Forms.TreeView
-    Friend WithEvents TabControlDesignSection As System.Windows.Forms.TabControl
-    Friend WithEvents RBTN_Show_CF As Elegant.Ui.ToggleButton
-    Friend WithEvents RBTN_Show_Dim As Elegant.Ui.ToggleButton
-    Friend WithEvents RBTN_Show_Assumptions As Elegant.Ui.ToggleButton
-    Friend WithEvents RBTN_ShowXY As Elegant.Ui.ToggleButton
-    Friend WithEvents RBTN_Snap As Elegant.Ui.ToggleButton
-    Friend WithEvents CNTM_Right As System.Windows.Forms.ContextMenuStrip
-    Friend WithEvents listLanguages As Elegant.Ui.ComboBox
-    Public WithEvents autosaveTimer As System.Windows.Forms.Timer
-    Friend WithEvents CBX_SupportLevels As Elegant.Ui.ComboBox
 
 
     Private Sub TREE_ALL_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TREE_ALL.DoubleClick

@@ -1,6 +1,6 @@
-Imports VALRANO
+Imports DEEPEX2014
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class DetailResult
     Public useStep As Boolean
     Public steps As Integer

@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 ''' <summary>
 ''' Holds one surcharge and writes its tractions onto matching triangle edges for each active stage.
 ''' </summary>

@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class EST_DxPermissibleEC8_EQ
     Inherits System.Windows.Forms.Form

@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 ''' <summary>
 ''' Modal dialog that links wall displacement Dx to behaviour factor R and base acceleration.
 ''' Callers read the public fields after construction. Result is True only after a successful

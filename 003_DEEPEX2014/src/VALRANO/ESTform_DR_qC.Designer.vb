@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class ESTform_DR_qC
     Inherits System.Windows.Forms.Form

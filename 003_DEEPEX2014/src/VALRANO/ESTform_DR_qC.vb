@@ -1,5 +1,5 @@
 Option Explicit On
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class ESTform_DR_qC
 
     Public DR As Double

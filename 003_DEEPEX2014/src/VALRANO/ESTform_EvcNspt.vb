@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports ZedGraph
 Imports correlationControl
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class ESTform_EvcNspt
 
     ' Userfriendly form for evaluating

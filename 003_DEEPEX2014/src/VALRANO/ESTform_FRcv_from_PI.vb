@@ -1,6 +1,6 @@
 Imports System.Xml
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class ESTform_FRcv_from_PI
 
   ''' <summary>

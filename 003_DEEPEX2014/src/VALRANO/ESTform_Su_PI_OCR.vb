@@ -2,7 +2,7 @@ Imports System.ComponentModel
 Imports ZedGraph
 
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class ESTform_Su_PI_OCR
 
     Public OCR As Double

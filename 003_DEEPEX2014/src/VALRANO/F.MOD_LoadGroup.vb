@@ -1,15 +1,15 @@
-Imports VALRANO.MOD_TrapLoadGroup
+Imports DEEPEX2014.MOD_TrapLoadGroup
 Imports System.Windows.Forms
 Imports System.Drawing
 Imports System.Xml
 
 
-Namespace VALRANO
+Namespace DEEPEX2014
 ''' <summary>
 ''' Each LoadGroup has an origin, a list of loads and nine per-stage totals. The totals are indexed
 ''' by stage from 0 to n and are kept the same length by ResizeResults and AddStage.
 ''' </summary>
-Module MOD_LoadGroup
+Public Module MOD_LoadGroup
 #Region "-------------------------------------------- LoadGroup"
     Public Class LoadGroup
         Public Name As String

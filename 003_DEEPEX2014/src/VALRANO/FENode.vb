@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 ''' <summary>
 ''' Node id, coordinates and degree-of-freedom count.
 ''' </summary>

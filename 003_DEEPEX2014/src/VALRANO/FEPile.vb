@@ -1,8 +1,8 @@
-Imports VALRANO.MOD_Lsection
-Imports VALRANO.MOD_MohrCircle
-Imports VALRANO.MOD_deepex_math
+Imports DEEPEX2014.MOD_Lsection
+Imports DEEPEX2014.MOD_MohrCircle
+Imports DEEPEX2014.MOD_deepex_math
 Imports System.IO
-Namespace VALRANO
+Namespace DEEPEX2014
 Class FEPile
     Inherits FE_Support
     Public WallIndex As Integer = -1

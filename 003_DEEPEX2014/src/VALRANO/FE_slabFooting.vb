@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Class FE_slabFooting
     Inherits FE_Support
 

@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class FElinearTriangle
     ''' <summary>
     ''' N1 to N3 hold node ids, not node objects.

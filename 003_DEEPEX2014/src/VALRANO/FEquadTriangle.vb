@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class FEquadTriangle
     Public N1 As FENode
     Public N2 As FENode

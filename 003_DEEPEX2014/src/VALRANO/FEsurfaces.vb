@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 ''' <summary>
 ''' A surface is a polyline: at vertex i, yL is the level reached from the left and yR the level
 ''' leaving to the right. Segment i runs from (x(i), yR(i)) to (x(i+1), yL(i+1)), so yL &lt;&gt; yR
@@ -530,7 +530,7 @@ Public Class FEsurfaces
             imesh = mesh.CheckIfExistingElseNewPoint(x(i), yR(i), CorrMesh, True)
             CorrMesh = getCorrectedMesh(x(i + 1), meshD)
             imesh2 = mesh.CheckIfExistingElseNewPoint(x(i + 1), yL(i + 1), CorrMesh, True)
-            mesh.addsegment(New VALRANO.MeshSegment(mesh.points(imesh), mesh.points(imesh2)))
+            mesh.addsegment(New DEEPEX2014.MeshSegment(mesh.points(imesh), mesh.points(imesh2)))
         Next i
     End Sub
     ''' <summary>

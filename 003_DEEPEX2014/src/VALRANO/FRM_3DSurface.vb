@@ -1,14 +1,14 @@
-Imports VALRANO.MOD_3D_Project
-Imports VALRANO.Mod_Math
-Imports VALRANO.MOD_Constants
+Imports DEEPEX2014.MOD_3D_Project
+Imports DEEPEX2014.Mod_Math
+Imports DEEPEX2014.MOD_Constants
 Imports System.Drawing.Drawing2D
 Imports GeometryLibNet
-Imports VALRANO.MOD_NodeClass
-Imports VALRANO.MOD_Draw2DPlan
-Imports VALRANO.MOD_3D_Model
-Imports VALRANO.MOD_Surfaces3D
+Imports DEEPEX2014.MOD_NodeClass
+Imports DEEPEX2014.MOD_Draw2DPlan
+Imports DEEPEX2014.MOD_3D_Model
+Imports DEEPEX2014.MOD_Surfaces3D
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public Class FRM_3DSurface
     Inherits System.Windows.Forms.Form
 

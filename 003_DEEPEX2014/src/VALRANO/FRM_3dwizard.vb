@@ -1,5 +1,5 @@
 Imports System.ComponentModel
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public Class FRM_3Dwizard
     Inherits Form
 

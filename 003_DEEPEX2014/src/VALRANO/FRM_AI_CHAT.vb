@@ -6,7 +6,7 @@ Imports System.Net.Http
 Imports System.Text.Json.Serialization
 Imports System.Drawing.Text
 Imports System.Drawing.Imaging
-Namespace VALRANO
+Namespace DEEPEX2014
 ''' <summary>
 ''' Chat window. Keeps the history list in step with the saved file and the RichTextBox transcript,
 ''' and applies commands returned by the assistant to the design model.

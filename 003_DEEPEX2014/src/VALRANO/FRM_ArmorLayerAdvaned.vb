@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class FRM_ArmorLayerAdvaned
 
     Public GetVals As Boolean = True

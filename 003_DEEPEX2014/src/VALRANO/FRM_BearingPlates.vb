@@ -1,9 +1,9 @@
 Option Strict Off
 Option Explicit On
 
-Imports VALRANO.MODprojectInfo
+Imports DEEPEX2014.MODprojectInfo
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class FRM_BearingPlates
 
     Public GetValues As Boolean = False

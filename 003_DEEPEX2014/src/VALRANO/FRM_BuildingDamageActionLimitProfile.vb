@@ -1,7 +1,7 @@
 Imports System.ComponentModel
 Imports Elegant.Ui
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class FRM_BuildingDamageActionLimitProfile
 
     Public GetVals As Boolean

@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Class FRM_BuildingWiz
     Inherits System.Windows.Forms.Form
 

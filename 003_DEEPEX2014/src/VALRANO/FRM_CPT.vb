@@ -1,7 +1,7 @@
-Imports VALRANO.MOD_ImportCPT
+Imports DEEPEX2014.MOD_ImportCPT
 Imports System.ComponentModel
 
-Namespace VALRANO
+Namespace DEEPEX2014
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class FRM_CPT
     Inherits System.Windows.Forms.Form

@@ -1,6 +1,6 @@
-Imports VALRANO.MOD_3D_Project
+Imports DEEPEX2014.MOD_3D_Project
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class FRM_Coordinates
     Public GetValues As Boolean
     Private MyP1 As Dpoint

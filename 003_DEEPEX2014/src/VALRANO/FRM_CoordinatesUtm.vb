@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class FRM_CoordinatesUtm
     Public UTM_ZONE As Integer
     Public EASTING As Double

@@ -1,30 +1,18 @@
 Imports System.Drawing.Color
 Imports Clipper2Lib
-Imports VALRANO.Reports
+Imports DEEPEX2014.Reports
 Imports ZedGraph
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public Class FRM_Diagrams
     Inherits System.Windows.Forms.Form
 
-    Private stCheck As Boolean()
-    Public initialized As Boolean
-    Public nSEC As Integer
 
     ''' <summary>
     ''' These are Shared, so the symbol and colour cycles carry on across every form instance and
     ''' every redraw.
     ''' </summary>
-    Private Shared sym As Integer
-    Private Shared col As Integer
 
-    Friend WithEvents graph As correlationControl.CorrelationValuePicker
-    Friend WithEvents boxDiagram As System.Windows.Forms.ComboBox
-    Friend WithEvents listElements As System.Windows.Forms.ListView
-    Friend WithEvents listStages As System.Windows.Forms.ListView
-    Friend WithEvents lblElements As Elegant.Ui.Label
-    Friend WithEvents listDesignSections As System.Windows.Forms.ListView
-    Friend WithEvents boxType As System.Windows.Forms.ComboBox
 
     Public Sub updateTypes()
         boxType.Items.Clear()

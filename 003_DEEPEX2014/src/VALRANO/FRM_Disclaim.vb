@@ -1,6 +1,6 @@
 Imports System.Xml
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class FRM_Disclaim
 
     Public Sub New(ByRef xDoc As XmlDocument, ByRef node As XmlElement)

@@ -7,7 +7,7 @@ Imports DevExpress.XtraPrinting
 Imports DevExpress.XtraReports.UI
 Imports System.Drawing.Printing
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public Class FRM_DrawPlanNew
     Inherits System.Windows.Forms.UserControl
 

@@ -1,8 +1,8 @@
-Imports ValraNo.MOD_SubwayAlignment
+Imports DEEPEX2014.MOD_SubwayAlignment
 Imports ValriLix
 Imports ValriLix.Projections
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public Class FRM_DrawPlanNew
     Inherits System.Windows.Forms.UserControl
 

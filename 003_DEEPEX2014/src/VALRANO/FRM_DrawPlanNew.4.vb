@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public Class FRM_DrawPlanNew
     Inherits UserControl
 

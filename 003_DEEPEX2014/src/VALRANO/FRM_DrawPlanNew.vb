@@ -1,20 +1,20 @@
 Imports System.ComponentModel
 Imports System.Windows.Forms
-Imports VALRANO.RenveVoLCalcsProj
-Imports VALRANO.SHAREDmodule
+Imports DEEPEX2014.RenveVoLCalcsProj
+Imports DEEPEX2014.SHAREDmodule
 Imports GMap.NET
 Imports GMap.NET.WindowsForms
 Imports SHARED_CAD_ROUTINES
 Imports Elegant.Ui
-Imports VALRANO.MOD_3D_Project
-Imports VALRANO.MODsubstructures_v2
+Imports DEEPEX2014.MOD_3D_Project
+Imports DEEPEX2014.MODsubstructures_v2
 Imports TopoMarkMapProjections
 Imports YieldPointLink
 Imports netDxf.Tables
-Imports VALRANO.MOD_SensorConnectorDS
+Imports DEEPEX2014.MOD_SensorConnectorDS
 
 
-Namespace VALRANO
+Namespace DEEPEX2014
     <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
     Partial Public Class FRM_DrawPlanNew
         Inherits System.Windows.Forms.UserControl

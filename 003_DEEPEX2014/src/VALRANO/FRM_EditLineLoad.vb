@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class FRM_EditLineLoad
     Public GetValues As Boolean = False
     Private MyLD As MOD_LineLoads.LineLoad

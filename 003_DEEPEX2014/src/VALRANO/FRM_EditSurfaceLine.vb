@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 ''' <summary>
 ''' Modal editor for one surface line. Each editing constructor shows the dialog itself and writes
 ''' back only after OK.

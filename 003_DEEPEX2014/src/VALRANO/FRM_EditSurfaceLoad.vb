@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 ''' <summary>
 ''' Dialog for one surcharge. The constructor copies the project surcharge into MySD, fills the
 ''' fields, shows itself modally, and writes back to the project only if OK set GetValues.

@@ -1,6 +1,6 @@
 Imports System.Xml
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class FRM_Explode3D
     Public GetVals As Boolean
 

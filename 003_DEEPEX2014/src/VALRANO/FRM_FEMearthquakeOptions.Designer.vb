@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Class FRM_FEMearthquakeOptions
     Inherits System.Windows.Forms.Form

@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class FRM_FEMearthquakeOptions
     Public Sub New()
         ' This call is required by the Windows Form Designer.

@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class FRM_GMAPtool
 
     Friend Sub New(ByRef MyWidth As Integer, ByRef MyHeight As Integer, ByRef MyZoom As Double, ByRef MyPos As Dpoint, ByRef IsLatLong As Boolean, ByRef ViewFiltrs As SensorFilterOptions, ByRef MaxDist As Double)

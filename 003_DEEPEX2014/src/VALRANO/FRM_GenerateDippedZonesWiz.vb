@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class FRM_GenerateDippedZonesWiz
     Public dipAngle As Double
     Public getVals As Double

@@ -1,8 +1,8 @@
-Imports VALRANO.MOD_3D_Project.Project3D
-Imports VALRANO.MOD_GeotechTest
-Imports VALRANO.MOD_Localization
-Imports VALRANO.MOD_SoilStatPoint
-Namespace VALRANO
+Imports DEEPEX2014.MOD_3D_Project.Project3D
+Imports DEEPEX2014.MOD_GeotechTest
+Imports DEEPEX2014.MOD_Localization
+Imports DEEPEX2014.MOD_SoilStatPoint
+Namespace DEEPEX2014
 Public Class FRM_GeoTechTest
     Public GetVals As Boolean
     Private MyT As New List(Of GeotechTest)

@@ -1,10 +1,10 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class FRM_Geogrids
     Public GetValues As Boolean = False
     ''' <summary>
     ''' Working copies of Project3D.GeoGrids. Edits go here, so Cancel leaves the project untouched.
     ''' </summary>
-    Private MySS1 As New List(Of VALRANO.GeoGrid)
+    Private MySS1 As New List(Of DEEPEX2014.GeoGrid)
     ''' <summary>
     ''' Kept in step with MySS1. Each entry holds the original index of that geogrid in
     ''' Project3D.GeoGrids, or -1 for entries added here. Every add or remove on MySS1 must be
@@ -155,7 +155,7 @@ Public Class FRM_Geogrids
     ''' The parameter shadows the field of the same name. List order matches MySS1, so list indexes
     ''' are MySS1 indexes.
     ''' </summary>
-    Private Sub UpdateSSlist(ByVal MySS1 As List(Of VALRANO.GeoGrid))
+    Private Sub UpdateSSlist(ByVal MySS1 As List(Of DEEPEX2014.GeoGrid))
         Dim nc As Integer = MySS1.Count - 1
         Dim i As Integer
         LST_Geosynthetics.Items.Clear()

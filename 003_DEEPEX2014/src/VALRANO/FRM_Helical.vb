@@ -1,27 +1,22 @@
-Imports ValraNo.MOD_Helical
+Imports DEEPEX2014.MOD_Helical
 Imports RenveVo.MyMath
 Imports TopoMark.MapProjections
-Imports ValraNo.MOD_Section_Common
+Imports DEEPEX2014.MOD_Section_Common
 Imports rtnNetwork.Enumerations
 Imports MathNet.Numerics.LinearAlgebra.Double
-Imports ValraNo.RenveVoCSharp
+Imports DEEPEX2014.RenveVoCSharp
 Imports RenveVo
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public Class FRM_Helical
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents TXT_Aeffect As System.Windows.Forms.TextBox
-    Friend WithEvents ErrorProvider1 As System.Windows.Forms.ErrorProvider
-    Friend WithEvents LST_Tiebacks As System.Windows.Forms.ListBox
 
     ''' <summary>
     ''' Htemp holds the anchors being edited. Its index must match LST_Tiebacks, because every
     ''' handler reads and writes Htemp(SelectedIndex). nPlate selects which plate of that anchor the
     ''' plate fields edit.
     ''' </summary>
-    Dim Htemp() As Helical_Anchor
-    Dim nPlate As Integer
     Private Sub TXT_eC_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TXT_Ec.Validated
         ' Clears any error left on this box by an earlier failed Validating.
         ErrorProvider1.SetError(sender, "")

@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class FRM_HydraulicWaler
     Inherits System.Windows.Forms.Form

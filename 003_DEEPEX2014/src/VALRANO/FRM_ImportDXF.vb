@@ -1,7 +1,7 @@
 Imports System.ComponentModel
 Imports System.Windows.Forms
 Imports System.Xml
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class FRM_ImportDXF
 
 

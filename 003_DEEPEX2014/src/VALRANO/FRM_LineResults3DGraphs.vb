@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 Imports ZedGraph
 Imports correlationControl
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class FRM_LineResults3DGraphs
 
     Dim o As LineResults3d

@@ -1,6 +1,6 @@
 Imports System.Windows.Forms
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class FRM_ListSelect
     ''' <summary>
     ''' Stays -1 unless OK is pressed with an entry picked.

@@ -2,28 +2,18 @@ Option Strict Off
 'Created 4/25/07
 
 Imports MathNet.Numerics
-Imports VALRANO.MOD_Materials
-Imports valrano.MOD_Cloud_Compute
+Imports DEEPEX2014.MOD_Materials
+Imports DEEPEX2014.MOD_Cloud_Compute
 Imports netDxf
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public Class FRM_ModSupport
     Inherits System.Windows.Forms.Form
 
-    Private MySPIndex As Integer
-    Dim MySPindexNew As Integer
     ''' <summary>
     ''' True widens the allowed angle range and skips the vertical-angle checks.
     ''' </summary>
-    Dim IsSupportElement As Boolean
 
-    Friend WithEvents ErrorProvider1 As System.Windows.Forms.ErrorProvider
-    Friend WithEvents RBTN_EditSection As Elegant.Ui.Button
-    Friend WithEvents EfgGroupBox10 As System.Windows.Forms.GroupBox
-    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
-    Friend WithEvents DRP_MomentConnect As Elegant.Ui.DropDown
-    Friend WithEvents GRB_Temperature As System.Windows.Forms.GroupBox
-    Friend WithEvents PAN_AngB As System.Windows.Forms.Panel
 
     Private Sub TXT_Lfree_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles TXT_Lfree.Validating
         Try

@@ -1,94 +1,21 @@
-Imports VALRANO.MOD_FE_Tools
-Imports VALRANO.MOD_3D_Project
+Imports DEEPEX2014.MOD_FE_Tools
+Imports DEEPEX2014.MOD_3D_Project
 Imports Clipper2Lib
-Imports VALRANO.ERROR_MGR
-Imports VALRANO.ModMain
-Imports VALRANO.MOD_Supports
-Imports VALRANO.MY_SHORING.MOD_SSI
-Imports VALRANO.REV_Classes
-Imports VALRANO.MOD_GENERAL
-Imports VALRANO.MOD_XML_Support
-Imports VALRANO.MOD_STRUCT_TUBULAR
-Imports VALRANO.MOD_STRUCTURAL
+Imports DEEPEX2014.ERROR_MGR
+Imports DEEPEX2014.ModMain
+Imports DEEPEX2014.MOD_Supports
+Imports DEEPEX2014.MY_SHORING.MOD_SSI
+Imports DEEPEX2014.REV_Classes
+Imports DEEPEX2014.MOD_GENERAL
+Imports DEEPEX2014.MOD_XML_Support
+Imports DEEPEX2014.MOD_STRUCT_TUBULAR
+Imports DEEPEX2014.MOD_STRUCTURAL
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public Class FRM_ModSupport
     Inherits System.Windows.Forms.Form
 
-    Dim MySP As Support
-    Dim nSectionCur As Integer
 
-    Friend WithEvents TXT_Rfix As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_S As System.Windows.Forms.TextBox
-    Friend WithEvents CHK_AutoLength As System.Windows.Forms.CheckBox
-    Friend WithEvents TXT_Lfree As System.Windows.Forms.TextBox
-    Friend WithEvents Label5 As System.Windows.Forms.Label
-    Friend WithEvents TXT_Lfix As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_Angle As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_AngleB As TextBox
-    Friend WithEvents TXT_X As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_Z As System.Windows.Forms.TextBox
-    Friend WithEvents CBX_Index As System.Windows.Forms.ComboBox
-    Friend WithEvents CHK_Active As Elegant.Ui.CheckBox
-    Friend WithEvents CHK_NonLinear As Elegant.Ui.CheckBox
-    Friend WithEvents TXT_LLslab As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_LuV As System.Windows.Forms.TextBox
-    Friend WithEvents CHK_UserUnbraced As System.Windows.Forms.CheckBox
-    Friend WithEvents TXT_LuH As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_Prestress As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_Pr1 As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_Pr2 As System.Windows.Forms.TextBox
-    Friend WithEvents CHK_AdjustPrestress As System.Windows.Forms.CheckBox
-    Friend WithEvents TXT_ELPL_Stiff As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_FSP_MAX As System.Windows.Forms.TextBox
-    Friend WithEvents CBX_ELPL_MatIndex As ComboBox
-    Friend WithEvents CBX_MatType As ComboBox
-    Friend WithEvents CHK_ELPL_UseMaterial As CheckBox
-    Friend WithEvents TXT_FSP_MIN As TextBox
-    Friend WithEvents TXT_K As TextBox
-    Friend WithEvents TXT_Krot As TextBox
-    Friend WithEvents GRB_PrestressOptions As GroupBox
-    Friend WithEvents EfgGroupBox7 As GroupBox
-    Friend WithEvents GRB_Unbraced As System.Windows.Forms.GroupBox
-    Friend WithEvents LAB_L6 As System.Windows.Forms.Label
-    Friend WithEvents SLAB_EffectI As Elegant.Ui.NumericUpDown
-    Friend WithEvents TXT_ThermalE As TextBox
-    Friend WithEvents CHK_AllowTension As Elegant.Ui.CheckBox
-    Friend WithEvents CHK_IsSlave As Elegant.Ui.CheckBox
-    Friend WithEvents CBX_Permanent As ComboBox
-    Friend WithEvents PAN_HeelBlock As Panel
-    Friend WithEvents CHK_ConnectToHeelBlock As Elegant.Ui.CheckBox
-    Friend WithEvents CBX_HeelBlocks As ComboBox
-    Friend WithEvents Button1N As Elegant.Ui.Button
-    Friend WithEvents CBX_SupportType As ComboBox
-    Friend WithEvents CHK_IsHelical As Elegant.Ui.CheckBox
-    Friend WithEvents CHK_TreatAsBaseSlab As Elegant.Ui.CheckBox
-    Friend WithEvents CHK_SecondaryPY As Elegant.Ui.CheckBox
-    Friend WithEvents CBX_Position2 As ComboBox
-    Friend WithEvents TXT_PhAcc As TextBox
-    Friend WithEvents TXT_PyAcc As TextBox
-    Friend WithEvents TXT_Temperature As TextBox
-    Friend WithEvents TXT_BetaTemp As TextBox
-    Friend WithEvents CHK_AdjustStiffness As System.Windows.Forms.CheckBox
-    Friend WithEvents PAN_Rfix As Panel
-    Friend WithEvents PAN_StiffnessOptions As Panel
-    Friend WithEvents TXT_StiffnessAdjustPercent As TextBox
-    Friend WithEvents CBX_SharedSuppIndx As ComboBox
-    Friend WithEvents CHK_ShareLoad As CheckBox
-    Friend WithEvents CBX_SectionType As ComboBox
-    Friend WithEvents TXT_BaseReactModulus As TextBox
-    Friend WithEvents CBX_BaseReaction As ComboBox
-    Friend WithEvents CHK_TipIsPlugged As CheckBox
-    Friend WithEvents CBX_DrivenConcType As ComboBox
-    Friend WithEvents CBX_PileTypeMethod As ComboBox
-    Friend WithEvents CHK_ReleaseVerticalReaction As System.Windows.Forms.CheckBox
-    Friend WithEvents CHK_ReleaseEndReaction As System.Windows.Forms.CheckBox
-    Friend WithEvents TXT_Width As TextBox
-    Friend WithEvents TXT_MinEccentricity As TextBox
-    Friend WithEvents TXT_MinEccentricityY As TextBox
-    Friend WithEvents CBX_MSE_ConnectStrengthType As ComboBox
-    Friend WithEvents TXT_MSE_ConnectionStrengthUser As TextBox
-    Friend WithEvents TXT_MSE_ConnectionStrengthPercent As TextBox
 
 
 #Region "Aging"

@@ -1,6 +1,6 @@
 Imports System.ComponentModel
 Imports System.Xml
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class FRM_MomentLoad
     Private nSectionCur As Integer
     Public GetValues As Boolean = False

@@ -1,7 +1,7 @@
 Imports System.Xml
-Imports VALRANO.MOD_InclinoViewer
+Imports DEEPEX2014.MOD_InclinoViewer
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class FRM_Open
     Inherits System.Windows.Forms.Form
     Public GetVals As Boolean

@@ -1,6 +1,6 @@
 Imports System.ComponentModel
 
-Namespace VALRANO
+Namespace DEEPEX2014
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class FRM_QuickCalcOptions
     Inherits System.Windows.Forms.Form

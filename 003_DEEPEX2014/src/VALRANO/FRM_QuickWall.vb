@@ -1,22 +1,8 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public Class FRM_QuickWall
     Inherits System.Windows.Forms.Form
 
-    Dim nDS As Integer
-    Dim MyWindex As Integer
-    Dim WtempI As WallInstance
-    Dim Rtemp As RT_Wall
-    Dim OptionEditWallElementB As Boolean
-    Dim iSec As Integer
 
-    Friend WithEvents CBX_Wall As Elegant.Ui.ComboBox
-    Friend WithEvents DGR As System.Windows.Forms.DataGridView
-    Friend WithEvents CHK_WALL_ELEM_UseDifferentSection As Elegant.Ui.CheckBox
-    Friend WithEvents CBX_WallElementSection As Elegant.Ui.ComboBox
-    Friend WithEvents CHK_WallIsInclined As Elegant.Ui.CheckBox
-    Friend WithEvents PAN_BETA_ROT As System.Windows.Forms.Panel
-    Friend WithEvents GRB_Footing As System.Windows.Forms.GroupBox
-    Friend WithEvents CHK_HasBaseFooting As Elegant.Ui.CheckBox
 
     Private Sub CHK_WALL_ELEM_UseDifferentSection_Clicked(sender As Object, e As System.EventArgs) Handles CHK_WALL_ELEM_UseDifferentSection.Click
         If CHK_WALL_ELEM_UseDifferentSection.Checked = True Then

@@ -1,22 +1,22 @@
 Imports System.Windows.Forms
-Imports VALRANO.MOD_Triedri
-Imports VALRANO.MODgraphs
+Imports DEEPEX2014.MOD_Triedri
+Imports DEEPEX2014.MODgraphs
 Imports GMap.NET.MapProviders
-Imports VALRANO.MOD_Footings
+Imports DEEPEX2014.MOD_Footings
 Imports Microsoft.VisualBasic.FileIO
-Imports VALRANO.MOD_PileDesign
-Imports VALRANO.MOD_PILE_DEEPFND
-Imports VALRANO.MOD_3D_Project
-Imports VALRANO.MOD_Solids
-Imports VALRANO.MOD_Abutments
-Imports VALRANO.Mod_2DGraphs
-Imports VALRANO.ModMain
-Imports VALRANO.MOD_RT_WALL
-Imports VALRANO.MOD_Draw2DPlan
-Imports VALRANO.MOD_Draw2DAbutment
-Imports VALRANO.MOD_SegmentalBlock
+Imports DEEPEX2014.MOD_PileDesign
+Imports DEEPEX2014.MOD_PILE_DEEPFND
+Imports DEEPEX2014.MOD_3D_Project
+Imports DEEPEX2014.MOD_Solids
+Imports DEEPEX2014.MOD_Abutments
+Imports DEEPEX2014.Mod_2DGraphs
+Imports DEEPEX2014.ModMain
+Imports DEEPEX2014.MOD_RT_WALL
+Imports DEEPEX2014.MOD_Draw2DPlan
+Imports DEEPEX2014.MOD_Draw2DAbutment
+Imports DEEPEX2014.MOD_SegmentalBlock
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public Class FRM_RT_Wall
     Inherits System.Windows.Forms.Form
 

@@ -1,22 +1,11 @@
 Imports System.ComponentModel
 Imports System.Math
-Imports VALRANO.MOD_3D_Project
+Imports DEEPEX2014.MOD_3D_Project
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public Class FRM_RT_Wall
     Inherits System.Windows.Forms.Form
 
-    Private Rtemp As MOD_RT_WALL.RT_Wall
-    Friend WithEvents ErrorProvider1 As System.Windows.Forms.ErrorProvider
-    Friend WithEvents DGV_Blocks As System.Windows.Forms.DataGridView
-    Friend WithEvents TXT_HwallWiz As System.Windows.Forms.TextBox
-    Friend WithEvents DGV_DRAIN_XBASE As System.Windows.Forms.DataGridView
-    Friend WithEvents TXT_DRAIN_R As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_DRAIN_y As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_DRAIN_X As System.Windows.Forms.TextBox
-    Friend WithEvents LST_GAL As System.Windows.Forms.ListBox
-    Friend WithEvents TXT_H As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_B As System.Windows.Forms.TextBox
 
 #Region "Blocks"
     Private Sub DGV_Blocks_CellValidated(sender As Object, e As DataGridViewCellEventArgs) Handles DGV_Blocks.CellValidated

@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class FRM_Resist_PassiveSlopeOptions
     Public GetVals As Boolean
     Public MyStageIndex As Integer

@@ -1,6 +1,6 @@
 Option Explicit On
 Imports System.ComponentModel
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class FRM_RollerLoads
     Public getVals As Boolean
     Private Rtemp As New List(Of RollerLoad)

@@ -1,5 +1,5 @@
 Imports System.ComponentModel
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class FRM_SelectLoadCombination
     Public GetVals As Boolean = False
 

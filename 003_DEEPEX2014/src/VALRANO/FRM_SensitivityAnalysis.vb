@@ -1,7 +1,7 @@
 Imports System.Windows.Forms.ListView
 Imports System.Xml
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Friend Class FRM_SensitivityAnalysis
     Dim DSref As MOD_DesignSectionClass.DesignSection
     Dim dsindex As Integer = 0

@@ -1,34 +1,12 @@
 Imports System.Windows.Forms
 Imports Networker
-Imports VALRANO.MOD_3D_Project
-Imports VALRANO.MOD_DesignSections
+Imports DEEPEX2014.MOD_3D_Project
+Imports DEEPEX2014.MOD_DesignSections
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public Class FRM_SoilNail
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents CBX_Plate As System.Windows.Forms.ComboBox
-    Friend WithEvents Label37 As System.Windows.Forms.Label
-    Friend WithEvents Label38 As System.Windows.Forms.Label
-    Friend WithEvents TXT_RatP As System.Windows.Forms.Label
-    Friend WithEvents Label39 As System.Windows.Forms.Label
-    Friend WithEvents Label40 As System.Windows.Forms.Label
-    Friend WithEvents TXT_PunchFactored As System.Windows.Forms.Label
-    Friend WithEvents Label41 As System.Windows.Forms.Label
-    Friend WithEvents LAB_DX1 As System.Windows.Forms.Label
-    Friend WithEvents TXT_PunchPER As System.Windows.Forms.Label
-    Friend WithEvents Label43 As System.Windows.Forms.Label
-    Friend WithEvents LAB_DX2 As System.Windows.Forms.Label
-    Friend WithEvents TXT_PunchingDepth As System.Windows.Forms.Label
-    Friend WithEvents Label42 As System.Windows.Forms.Label
-    Friend WithEvents LAB_A1 As System.Windows.Forms.Label
-    Friend WithEvents TXT_PunchBaseA As System.Windows.Forms.Label
-    Friend WithEvents Label47 As System.Windows.Forms.Label
-    Friend WithEvents TXT_PmaxMob As System.Windows.Forms.Label
-    Friend WithEvents LAB_F16 As System.Windows.Forms.Label
-    Friend WithEvents Label44 As System.Windows.Forms.Label
-    Friend WithEvents TXT_Poface As System.Windows.Forms.Label
-    Friend WithEvents LAB_F15 As System.Windows.Forms.Label
 
 #Region "Design&Graphics"
 
@@ -36,7 +14,7 @@ Partial Public Class FRM_SoilNail
     ''' This variable Is a boolean that Is set To true when you press "OK"
     ''' </summary>
     ''' <remarks></remarks>
-    Dim GetValues As Boolean = False
+    Public GetValues As Boolean = False
 
 #End Region
 

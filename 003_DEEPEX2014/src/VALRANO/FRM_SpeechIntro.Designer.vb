@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class FRM_SpeechIntro
     Inherits System.Windows.Forms.Form

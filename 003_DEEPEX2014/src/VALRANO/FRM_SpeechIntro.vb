@@ -1,7 +1,7 @@
 Imports System.Speech.Recognition
-Imports VALRANO.MOD_DeepSpeech
+Imports DEEPEX2014.MOD_DeepSpeech
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class FRM_SpeechIntro
 
     Public VoiceIsOn As Boolean = False

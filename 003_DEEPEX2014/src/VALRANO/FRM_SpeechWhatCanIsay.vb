@@ -1,6 +1,6 @@
-Imports VALRANO.MOD_DeepSpeech
+Imports DEEPEX2014.MOD_DeepSpeech
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class FRM_SpeechWhatCanIsay
 
     Sub New()

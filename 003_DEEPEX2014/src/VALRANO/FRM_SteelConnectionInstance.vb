@@ -1,52 +1,8 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public Class FRM_SteelConnectionInstance
     Inherits System.Windows.Forms.Form
 
-    Private s3 As Strut3DD
-    Private c As SteelConnectionInstance
-    Public GetVals As Boolean
-    Dim P33 As Project3D_Deep
 
-    Friend WithEvents GRB_WELDS_H_FLAT As System.Windows.Forms.GroupBox
-    Friend WithEvents FlangeBL As System.Windows.Forms.Label
-    Friend WithEvents FLangeOutL As System.Windows.Forms.Label
-    Friend WithEvents FlangeTL As System.Windows.Forms.Label
-    Friend WithEvents FlangeInLT As System.Windows.Forms.Label
-    Friend WithEvents WebT As System.Windows.Forms.Label
-    Friend WithEvents FlangeInLB As System.Windows.Forms.Label
-    Friend WithEvents WebB As System.Windows.Forms.Label
-    Friend WithEvents FlangeInRT As System.Windows.Forms.Label
-    Friend WithEvents FlangeBR As System.Windows.Forms.Label
-    Friend WithEvents FlangeInRB As System.Windows.Forms.Label
-    Friend WithEvents FlangeOutR As System.Windows.Forms.Label
-    Public WithEvents CBX_StrutWeld As System.Windows.Forms.ComboBox
-    Friend WithEvents GRB_WELDS_HS As System.Windows.Forms.GroupBox
-    Friend WithEvents HS_FlangeBot As System.Windows.Forms.Label
-    Friend WithEvents HS_WebLeft As System.Windows.Forms.Label
-    Friend WithEvents HS_FlangeTop As System.Windows.Forms.Label
-    Friend WithEvents HS_WebR As System.Windows.Forms.Label
-    Friend WithEvents GRB_WELDS_CIRC As System.Windows.Forms.GroupBox
-    Friend WithEvents DGV As System.Windows.Forms.DataGridView
-    Friend WithEvents DGV_STIFF As System.Windows.Forms.DataGridView
-    Friend WithEvents PAN_STUB_DIM As System.Windows.Forms.Panel
-    Friend WithEvents PAN_STUB_PLATE As System.Windows.Forms.Panel
-    Friend WithEvents PAN_STUB_SECTION As System.Windows.Forms.Panel
-    Friend WithEvents CBX_STUB_TYPE As System.Windows.Forms.ComboBox
-    Friend WithEvents TXT_WeldStressCheck As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_StiffenerRC As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_STIFFENER_CONDITION As System.Windows.Forms.Label
-    Friend WithEvents TXT_StiffenerRT As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_STIFF_REQ_ALL As System.Windows.Forms.Label
-    Friend WithEvents TXT_WeldStressCheckMax As System.Windows.Forms.TextBox
-    Friend WithEvents GRB_STUB_RES As System.Windows.Forms.GroupBox
-    Friend WithEvents COL_LOCATION As System.Windows.Forms.DataGridViewComboBoxColumn
-    Friend WithEvents COL_T As System.Windows.Forms.DataGridViewTextBoxColumn
-    Friend WithEvents COL_H As System.Windows.Forms.DataGridViewTextBoxColumn
-    Friend WithEvents COL_W As System.Windows.Forms.DataGridViewTextBoxColumn
-    Friend WithEvents GRB_PLATE_WELDS As System.Windows.Forms.GroupBox
-    Friend WithEvents PAN_STUB_CLEAR As System.Windows.Forms.Panel
-    Friend WithEvents PAN_STUB_COVER_PL As System.Windows.Forms.Panel
-    Friend WithEvents CBX_STUB_PLATE As System.Windows.Forms.ComboBox
 
     ''' <summary>
     ''' Pushes the model's welds onto the labels. The SideIndex-to-label mapping must match the one

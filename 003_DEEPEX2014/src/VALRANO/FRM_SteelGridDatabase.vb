@@ -1,6 +1,6 @@
-Imports VALRANO.ModMain
+Imports DEEPEX2014.ModMain
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class FRM_SteelGridDatabase
 
     Public b As Double

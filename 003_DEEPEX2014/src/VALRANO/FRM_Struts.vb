@@ -1,13 +1,13 @@
-Imports VALRANO.MOD_3D_Project
-Imports VALRANO.MOD_Materials
-Imports VALRANO.MOD_SectionTypes
-Imports VALRANO.MOD_Struts
-Imports VALRANO.ModMain
-Imports VALRANO.MOD_Connections
-Imports VALRANO.MOD_Output
+Imports DEEPEX2014.MOD_3D_Project
+Imports DEEPEX2014.MOD_Materials
+Imports DEEPEX2014.MOD_SectionTypes
+Imports DEEPEX2014.MOD_Struts
+Imports DEEPEX2014.ModMain
+Imports DEEPEX2014.MOD_Connections
+Imports DEEPEX2014.MOD_Output
 
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public Class FRM_Struts
     Inherits System.Windows.Forms.Form
 
@@ -18,21 +18,7 @@ Partial Public Class FRM_Struts
     ''' order must match the list items. The Validating handlers compare typed values against
     ''' Project3D.Struts, and the Validated handlers write into MyST1.
     ''' </summary>
-    Private MyST1() As Strut
-    Private MsgRenameStrut As String
 
-    Friend WithEvents CHK_FillWithConcrete As System.Windows.Forms.CheckBox
-    Friend WithEvents CBX_Fc As ComboBox
-    Friend WithEvents TXT_Econc As TextBox
-    Friend WithEvents TXT_Name As TextBox
-    Friend WithEvents LST_Struts As ListBox
-    Friend WithEvents CBX_SteelSection As ComboBox
-    Friend WithEvents CBX_Pipe As ComboBox
-    Friend WithEvents ErrorProvider1 As ErrorProvider
-    Friend WithEvents TXT_RED_TpMin As TextBox
-    Friend WithEvents TXT_RED_TpMax As TextBox
-    Friend WithEvents TXT_RED_DPmin As TextBox
-    Friend WithEvents TXT_RED_DpMax As TextBox
 
 #End Region
 

@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class FRM_SuProfile
     Public getVals As Boolean
     Private L As New List(Of SuProfile)

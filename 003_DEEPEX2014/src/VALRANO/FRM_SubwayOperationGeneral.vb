@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class FRM_SubwayOperationGeneral
     Public GetVals As Boolean
     Dim OP As New SubwayOperationalCostHolder

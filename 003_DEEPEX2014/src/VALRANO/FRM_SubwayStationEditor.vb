@@ -1,9 +1,9 @@
-Imports VALRANO.MOD_3D_Project
-Imports VALRANO.MOD_Walls
-Imports VALRANO.MOD_RC_Slab
+Imports DEEPEX2014.MOD_3D_Project
+Imports DEEPEX2014.MOD_Walls
+Imports DEEPEX2014.MOD_RC_Slab
 Imports ValriLix
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class FRM_SubwayStationEditor
     Friend Sub New(ByRef o As MOD_SubwayAlignment.StationTemplate)
 

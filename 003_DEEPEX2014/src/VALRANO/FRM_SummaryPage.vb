@@ -1,11 +1,11 @@
 Imports System.Runtime.InteropServices
 Imports System.Windows.Forms.VisualStyles.VisualStyleElement
-Imports VALRANO.ModDXF
+Imports DEEPEX2014.ModDXF
 Imports System.Security.Cryptography
 Imports Elegant.Ui
 Imports Elegant.Ui.ConversionSupport
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public Class FRM_SummaryPage
     Inherits System.Windows.Forms.Form
 

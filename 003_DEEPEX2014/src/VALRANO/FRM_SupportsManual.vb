@@ -1,5 +1,5 @@
 Imports System.Xml
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class FRM_SupportsManual
     Dim nST1 As Integer
     Dim DTB As New DataTable("SupportData")

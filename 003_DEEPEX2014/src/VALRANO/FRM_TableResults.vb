@@ -4,60 +4,10 @@ Imports netDxf.Units
 Imports System.Xml
 
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public Class FRM_TableResults
     Inherits System.Windows.Forms.Form
 
-    Private WithEvents Panel4 As Elegant.Ui.Panel
-    Private WithEvents Panel3 As Elegant.Ui.Panel
-    Private WithEvents Label5 As Elegant.Ui.Label
-    Private WithEvents Label6 As Elegant.Ui.Label
-    Private WithEvents Txt_Water2 As Elegant.Ui.TextBox
-    Private WithEvents Txt_EQ2 As Elegant.Ui.TextBox
-    Private WithEvents Btn_CalcRight As Elegant.Ui.Button
-    Private WithEvents Txt_Surch2 As Elegant.Ui.TextBox
-    Private WithEvents Txt_Soil2 As Elegant.Ui.TextBox
-    Private WithEvents Txt_Water1 As Elegant.Ui.TextBox
-    Private WithEvents Txt_EQ1 As Elegant.Ui.TextBox
-    Private WithEvents Txt_Surch1 As Elegant.Ui.TextBox
-    Private WithEvents Txt_Soil1 As Elegant.Ui.TextBox
-    Private WithEvents Btn_CalcLeft As Elegant.Ui.Button
-    Private WithEvents Txt_SecRight As Elegant.Ui.TextBox
-    Private WithEvents Txt_FirstRight As Elegant.Ui.TextBox
-    Private WithEvents Txt_SecLeft As Elegant.Ui.TextBox
-    Private WithEvents Txt_FirstLeft As Elegant.Ui.TextBox
-    Friend WithEvents Tab_FEMs As System.Windows.Forms.TabPage
-    Friend WithEvents DGV_FEMs As System.Windows.Forms.DataGridView
-    Friend WithEvents TAB_Envelope As System.Windows.Forms.TabPage
-    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
-    Friend WithEvents BTN_GEN_ENV As System.Windows.Forms.Button
-    Friend WithEvents CBX_ST2 As System.Windows.Forms.ComboBox
-    Friend WithEvents Label9b As System.Windows.Forms.Label
-    Friend WithEvents CBX_ST1 As System.Windows.Forms.ComboBox
-    Friend WithEvents Label8b As System.Windows.Forms.Label
-    Friend WithEvents DGV_ENV_CUSTOM As System.Windows.Forms.DataGridView
-    Friend WithEvents CHK_ReportUnitL As System.Windows.Forms.CheckBox
-    Friend WithEvents CHK_GenUltimateEnvelope As System.Windows.Forms.CheckBox
-    Friend WithEvents TabPage7 As System.Windows.Forms.TabPage
-    Friend WithEvents DGV_SUPELEMENT As System.Windows.Forms.DataGridView
-    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
-    Friend WithEvents CHK_SUPELEM_ULT_ENV As System.Windows.Forms.CheckBox
-    Friend WithEvents BTN_GEN_SUPELEM_ENVELOPE As System.Windows.Forms.Button
-    Friend WithEvents CBX_SUPELEM_ST2 As System.Windows.Forms.ComboBox
-    Friend WithEvents Label8 As System.Windows.Forms.Label
-    Friend WithEvents CBX_SUPELEM_ST1 As System.Windows.Forms.ComboBox
-    Friend WithEvents Label9 As System.Windows.Forms.Label
-    Friend WithEvents Label10 As System.Windows.Forms.Label
-    Friend WithEvents CBX_SUPELEMENT As System.Windows.Forms.ComboBox
-    Friend WithEvents BTN_COPY_DGR_SUPELEM As System.Windows.Forms.Button
-    Friend WithEvents BTN_COPY_ENV As System.Windows.Forms.Button
-    Friend WithEvents CHK_SUPELEM_ALL As System.Windows.Forms.CheckBox
-    Friend WithEvents LAB_F9 As System.Windows.Forms.Label
-    Private WithEvents TXT_WaveL As Elegant.Ui.TextBox
-    Friend WithEvents Label12W As System.Windows.Forms.Label
-    Friend WithEvents LAB_F10 As System.Windows.Forms.Label
-    Private WithEvents TXT_WaveR As Elegant.Ui.TextBox
-    Friend WithEvents Label12WF As System.Windows.Forms.Label
 
     ''' <summary>
     ''' Localization-only constructor: it records the form's captions into xDoc under node and loads

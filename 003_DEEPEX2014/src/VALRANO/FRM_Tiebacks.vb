@@ -1,29 +1,8 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public Class FRM_Tiebacks
     Inherits System.Windows.Forms.Form
 
-    Dim tempStrandFactor As Double
-    Dim MyTB1() As Tieback
 
-    Friend WithEvents LST_Tiebacks As System.Windows.Forms.ListBox
-    Friend WithEvents TXT_Ixx As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_Zxx As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_Sxx As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_Dinternal As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_Nstrands2 As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_StrandEffective As System.Windows.Forms.TextBox
-    Friend WithEvents ErrorProvider1 As System.Windows.Forms.ErrorProvider
-    Friend WithEvents TXT_Nstrands As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_Afree As System.Windows.Forms.TextBox
-    Friend WithEvents BTN_FixColor As System.Windows.Forms.Button
-    Friend WithEvents BTN_FreeColor As System.Windows.Forms.Button
-    Friend WithEvents CBX_Dstrand As System.Windows.Forms.ComboBox
-    Friend WithEvents TXT_FallGeo As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_FmaxGeo As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_Fall As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_Fmax As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_FSgeotech As System.Windows.Forms.TextBox
-    Friend WithEvents CBX_Rtop As System.Windows.Forms.ComboBox
 
     Private Sub CBX_Dstrand_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles CBX_Dstrand.Validated
         ErrorProvider1.SetError(sender, "")

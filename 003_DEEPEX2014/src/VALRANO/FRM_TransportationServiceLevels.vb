@@ -1,6 +1,6 @@
-Imports VALRANO.MOD_RoutingTransportation
+Imports DEEPEX2014.MOD_RoutingTransportation
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class FRM_TransportationServiceLevels
     Public GETVALS As Boolean
     Friend TransportAvailale As New List(Of TransportAccessServiceLevel)

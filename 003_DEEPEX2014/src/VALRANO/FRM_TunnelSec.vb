@@ -2,13 +2,11 @@ Imports RenveVo.Api
 Imports DXFLib
 Imports MOD_3D_Project
 
-Namespace VALRANO
+Namespace DEEPEX2014
 
 Partial Public Class FRM_TunnelSec
     Inherits System.Windows.Forms.Form
 
-    Dim WithEvents Cadwindow As New CADwindowTunnel
-    Dim fire_linings As Boolean = False
 
     Public Sub New(ByRef o As Object, ByRef n As Object)
 

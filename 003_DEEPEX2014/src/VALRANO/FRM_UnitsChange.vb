@@ -1,7 +1,7 @@
-Imports VALRANO.MOD_UnitConversions
+Imports DEEPEX2014.MOD_UnitConversions
 Imports System.Xml
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class FRM_UnitsChange
     Public GetVals As Boolean
     Public U1 As Integer

@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class FRM_Unsat
     Public GetVals As Boolean
     Public MySoilType As Integer

@@ -1,38 +1,24 @@
 #Region "Imports"
 
-Imports VALRANO.MODprojectInfo
-Imports VALRANO.MOD_Concrete
-Imports VALRANO.MOD_ConcreteSections
+Imports DEEPEX2014.MODprojectInfo
+Imports DEEPEX2014.MOD_Concrete
+Imports DEEPEX2014.MOD_ConcreteSections
 
 
 #End Region
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public Class FRM_UserConcreteSection
     Inherits System.Windows.Forms.Form
 
 #Region "Fields"
 
-    Dim P3 As Project3
-    Friend MyC1 As ConcreteSection
-    Private GetValues As Boolean = False
-    Private LocalInfo As ProjectInformation
-    Friend DetailSec As MOD_ConcreteDetailSection.ConcreteDetailedSection
 
-    Dim COMM_Current As Integer = 0
-    Dim COMM_Draw_RebarLine As Integer = 1
-    Dim COMM_Draw_RebarSingle As Integer = 2
-    Dim COMM_Draw_RebarCircle As Integer = 3
-    Dim ClickIs As Integer = 0
-    Dim CUR_SEC_VIEW As Integer = 0
 
 #End Region 'Fields
 
 #Region "Methods"
-    Dim nWgeneral As Integer
-    Dim isBeam As Boolean
 
-    Private SCL As Double
 
     ''' <summary>
     ''' The dialog runs modally inside this constructor. All edits go to the working copy MyC1, and

@@ -1,7 +1,7 @@
 Imports System.Diagnostics.Eventing
 Imports RenveVoCloud.renvevo_cloud
 
-Namespace VALRANO
+Namespace DEEPEX2014
 ''' <summary>
 ''' Modal editor for one UtilityDamageCost. All edits go to a clone, and the caller's object is
 ''' replaced only when OK was pressed.

@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class FRM_VibratoryCompactorDatabase
     Public ExportIndx As Integer = -1
     Public GetVals As Boolean

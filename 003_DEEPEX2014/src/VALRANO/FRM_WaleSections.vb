@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public Class FRM_WaleSections
     Inherits System.Windows.Forms.Form
 
@@ -7,66 +7,11 @@ Partial Public Class FRM_WaleSections
     ''' must match the list box order. With no selection the index is -1, and the guarded handlers
     ''' skip the write.
     ''' </summary>
-    Dim WS As List(Of WaleSection)
 
     ''' <summary>
     ''' Working wale for drawing only. Its Index is reset to the current selection before each draw.
     ''' </summary>
-    Dim Wtemp As WaleBeam
 
-    Friend WithEvents LST_Wales As System.Windows.Forms.ListBox
-    Friend WithEvents CBX_SteelSection As System.Windows.Forms.ComboBox
-    Friend WithEvents RB_IsBeam As System.Windows.Forms.RadioButton
-    Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
-    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
-    Friend WithEvents GRB_Steel As System.Windows.Forms.GroupBox
-    Friend WithEvents TXT_rTSP As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_ZyySP As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_ZxxSP As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_CwSP As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_JSP As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_WSP As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_rYSP As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_rXSP As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_kSP As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_TwSP As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_tfSP As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_Bfsp As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_SyySP As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_SxxSP As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_IyySP As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_IxxSP As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_Asp As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_Dsp As System.Windows.Forms.TextBox
-    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
-    Friend WithEvents RB_IsConc As System.Windows.Forms.RadioButton
-    Friend WithEvents TXT_D As System.Windows.Forms.TextBox
-    Friend WithEvents CHK_AutoRotate As System.Windows.Forms.CheckBox
-    Friend WithEvents CHK_Rinternal As System.Windows.Forms.CheckBox
-    Friend WithEvents Label35 As System.Windows.Forms.Label
-    Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents TXT_AngleB As System.Windows.Forms.TextBox
-    Friend WithEvents CHK_CapBeam As System.Windows.Forms.CheckBox
-    Friend WithEvents CHK_UseMultBeams As System.Windows.Forms.CheckBox
-    Friend WithEvents Label4 As System.Windows.Forms.Label
-    Friend WithEvents TXT_Nbeams As System.Windows.Forms.TextBox
-    Friend WithEvents GRB_STL As System.Windows.Forms.GroupBox
-    Friend WithEvents CBX_FySteel As System.Windows.Forms.ComboBox
-    Friend WithEvents GRB_CONC As System.Windows.Forms.GroupBox
-    Friend WithEvents CBX_fyRebar As System.Windows.Forms.ComboBox
-    Friend WithEvents CBX_Fc As System.Windows.Forms.ComboBox
-    Friend WithEvents Label3 As System.Windows.Forms.Label
-    Friend WithEvents TXT_C As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_LC As System.Windows.Forms.Label
-    Friend WithEvents Label6 As System.Windows.Forms.Label
-    Friend WithEvents Label5 As System.Windows.Forms.Label
-    Friend WithEvents CBX_RebarMat As System.Windows.Forms.ComboBox
-    Friend WithEvents CBX_ConcMat As System.Windows.Forms.ComboBox
-    Friend WithEvents CBX_SteelMat As System.Windows.Forms.ComboBox
-    Friend WithEvents CBX_ConcreteSection As System.Windows.Forms.ComboBox
-    Friend WithEvents CHK_ManSteel As System.Windows.Forms.CheckBox
-    Friend WithEvents PIC_Draw1 As System.Windows.Forms.PictureBox
-    Friend WithEvents CBX_BEAM_TYPE As System.Windows.Forms.ComboBox
 
 
     Private Sub CBX_SoldierPile1_SelectedIndexChanged(sender As Object, e As System.EventArgs) Handles CBX_SteelSection.SelectedIndexChanged

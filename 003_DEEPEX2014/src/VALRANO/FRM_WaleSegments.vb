@@ -3,7 +3,7 @@ Imports System.Math
 Imports System.Type
 
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class FRM_WaleSegments
     Public Sub New(ByRef xDoc As System.Xml.XmlDocument, ByRef node As System.Xml.XmlElement)
         MyBase.New()

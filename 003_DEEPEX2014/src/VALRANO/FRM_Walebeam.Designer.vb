@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Class frm_Walebeam
     Inherits System.Windows.Forms.Form
 

@@ -1,7 +1,7 @@
-Imports VALRANO.MOD_ConcreteSections
+Imports DEEPEX2014.MOD_ConcreteSections
 Imports System.Drawing.Drawing2D
 Imports RenveVo2
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public Class FRM_Wall
     Inherits System.Windows.Forms.Form
     ''' <summary>

@@ -5,7 +5,7 @@ Imports Elegant.Ui
 Imports Microsoft.Win32
 
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public Class FRM_Wall
     Inherits System.Windows.Forms.Form
 

@@ -1,19 +1,19 @@
 Imports Networker.Data.IO
-Imports VALRANO.MOD_DesignSections
-Imports VALRANO.MOD_Beam
-Imports VALRANO.MOD_Materials
+Imports DEEPEX2014.MOD_DesignSections
+Imports DEEPEX2014.MOD_Beam
+Imports DEEPEX2014.MOD_Materials
 Imports System.ComponentModel
 Imports Networker
 Imports System.Text.Json
 Imports System.Text.Json.Serialization
 
-Imports VALRANO.MOD_GFRP_Material
+Imports DEEPEX2014.MOD_GFRP_Material
 Imports System.Runtime.InteropServices
 
 Imports System.Net.Http.Headers
 Imports GMap.NET
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public Class FRM_Wall
     Inherits System.Windows.Forms.Form
 

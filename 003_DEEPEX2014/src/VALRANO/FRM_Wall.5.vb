@@ -1,13 +1,13 @@
 Option Compare Text
-Imports VALRANO.MOD_Walls
-Imports VALRANO.MOD_SteelBeams
-Imports VALRANO.MOD_UnitConversions
-Imports VALRANO.MOD_WallTypeClass
+Imports DEEPEX2014.MOD_Walls
+Imports DEEPEX2014.MOD_SteelBeams
+Imports DEEPEX2014.MOD_UnitConversions
+Imports DEEPEX2014.MOD_WallTypeClass
 Imports System.ComponentModel
 Imports System.Runtime.InteropServices
 Imports DeepEx.ThreadHelper
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public Class FRM_Wall
     Inherits Form
 

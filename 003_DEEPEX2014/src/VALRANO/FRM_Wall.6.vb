@@ -1,8 +1,8 @@
 Imports System.Math
 Imports System.Linq
-Imports VALRANO
+Imports DEEPEX2014
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public Class FRM_Wall
     Inherits System.Windows.Forms.Form
 

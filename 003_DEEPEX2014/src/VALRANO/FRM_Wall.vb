@@ -1,160 +1,18 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public Class FRM_Wall
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents LAB_L6 As Label
-    Friend WithEvents LAB_L5 As Label
-    Friend WithEvents LAB_L4 As Label
-    Friend WithEvents LAB_L1 As Label
-    Friend WithEvents LAB_D8 As Label
-    Friend WithEvents LAB_SX4 As Label
-    Friend WithEvents LAB_SX3 As Label
-    Friend WithEvents LAB_Cw As Label
-    Friend WithEvents LAB_I3 As Label
-    Friend WithEvents LAB_WL1 As Label
-    Friend WithEvents LAB_D5 As Label
-    Friend WithEvents LAB_D3 As Label
-    Friend WithEvents LAB_D7 As Label
-    Friend WithEvents LAB_D6 As Label
-    Friend WithEvents LAB_D4 As Label
-    Friend WithEvents LAB_D2 As Label
-    Friend WithEvents LAB_SX2 As Label
-    Friend WithEvents LAB_SX1 As Label
-    Friend WithEvents LAB_I2 As Label
-    Friend WithEvents LAB_I1 As Label
-    Friend WithEvents LAB_A1 As Label
-    Friend WithEvents LAB_D1 As Label
-    Friend WithEvents LAB_L8 As Label
-    Friend WithEvents LAB_D12 As Label
-    Friend WithEvents LAB_D11 As Label
-    Friend WithEvents LAB_D10 As Label
-    Friend WithEvents LAB_SXL1 As Label
-    Friend WithEvents LAB_IL1 As Label
-    Friend WithEvents LAB_AL1 As Label
-    Friend WithEvents LAB_D9 As Label
-    Friend WithEvents LAB_D23 As Label
-    Friend WithEvents LAB_D22 As Label
-    Friend WithEvents LAB_A6 As Label
-    Friend WithEvents LAB_D17 As Label
-    Friend WithEvents LAB_D18 As Label
-    Friend WithEvents LAB_A4 As Label
-    Friend WithEvents LAB_A3 As Label
-    Friend WithEvents LAB_D15 As Label
-    Friend WithEvents LAB_D16 As Label
-    Friend WithEvents LAB_D14 As Label
-    Friend WithEvents Label71 As Label
-    Friend WithEvents LAB_A2 As Label
-    Friend WithEvents LAB_D13 As Label
-    Friend WithEvents LST As ListBox
-    Private WithEvents RBTN_Paste As Elegant.Ui.Button
-    Private WithEvents RBTN_Copy As Elegant.Ui.Button
-    Private WithEvents RBTN_DEL As Elegant.Ui.Button
-    Private WithEvents RBTN_New As Elegant.Ui.Button
 
-    Private WithEvents CBX_Rbot As Elegant.Ui.ComboBox
-    Private WithEvents CBX_Rtop As Elegant.Ui.ComboBox
-    Private WithEvents CBX_Rv As Elegant.Ui.ComboBox
-    Private WithEvents LAB_DX41 As Elegant.Ui.Label
-    Private WithEvents LAB_DX40 As Elegant.Ui.Label
-    Friend WithEvents CBX_SteelSection As ComboBox
-    Friend WithEvents CBX_SoldierPile1 As ComboBox
-    Friend WithEvents LAB_L15 As Label
-    Friend WithEvents COL_LBAR As DataGridViewComboBoxColumn
-    Friend WithEvents COL_R_Bar As DataGridViewComboBoxColumn
-    Friend WithEvents COL_RV_Bar As DataGridViewComboBoxColumn
-    Friend WithEvents LAB_DX50 As Label
-    Private WithEvents GAL_SoldierPiles As Elegant.Ui.Gallery
-    Friend WithEvents LAB_DX61 As Label
-    Friend WithEvents LAB_DX60 As Label
-    Friend WithEvents LAB_L20 As Label
-    Friend WithEvents LAB_DX55 As Label
-    Friend WithEvents LAB_S100 As Label
-    Friend WithEvents Label_A100 As Label
-    Friend WithEvents Label_I100 As Label
-    Friend WithEvents LAB_SX104 As Label
-    Friend WithEvents LAB_S101 As Label
-    Friend WithEvents LAB_D100 As Label
-    Friend WithEvents LAB_D104 As Label
-    Friend WithEvents LAB_D103 As Label
-    Friend WithEvents LAB_D102 As Label
-    Friend WithEvents LAB_D101 As Label
-    Friend WithEvents LAB_D108 As Label
-    Friend WithEvents LAB_D107 As Label
-    Friend WithEvents LAB_D106 As Label
-    Friend WithEvents LAB_D105 As Label
-    Friend WithEvents LAB_SX102 As Label
-    Private WithEvents LAB_S3 As Elegant.Ui.Label
-    Friend WithEvents LAB_L43 As Label
-    Friend WithEvents LAB_DX100 As Label
-    Private WithEvents CBX_T_SkinBar As Elegant.Ui.ComboBox
-    Private WithEvents CBX_T_InnerFlangeBars As Elegant.Ui.ComboBox
-    Private WithEvents CBX_T_WebRebars2 As Elegant.Ui.ComboBox
-    Private WithEvents LAB_FY10 As Elegant.Ui.Label
-    Private WithEvents LAB_DX71 As Elegant.Ui.Label
-    Friend WithEvents LAB_DX82 As Label
-    Friend WithEvents LAB_DX83 As Label
-    Friend WithEvents LAB_DX84 As Label
-    Friend WithEvents LAB_A82 As Label
-    Friend WithEvents LAB_DX85 As Label
-    Friend WithEvents LAB_A80 As Label
-    Friend WithEvents LAB_DX80 As Label
-    Friend WithEvents LAB_DX81 As Label
-    Friend WithEvents LAB_SX80 As Label
-    Friend WithEvents LAB_IX80 As Label
-    Friend WithEvents CBX_SheetPile1A As ComboBox
-    Friend WithEvents CBX_SheetPileA As ComboBox
-    Friend WithEvents LAB_DX31 As Label
-    Friend WithEvents LAB_DX30 As Label
-    Friend WithEvents LAB_FY3 As Label
-    Friend WithEvents LAB_FL2 As Label
-    Friend WithEvents LAB_FL1 As Label
-    Friend WithEvents LAB_M2 As Label
-    Friend WithEvents LAB_M1 As Label
-    Friend WithEvents LAB_Fy2 As Label
-    Friend WithEvents LAB_FY5 As Label
-    Friend WithEvents LAB_L103 As Label
-    Friend WithEvents LAB_L104 As Label
-    Friend WithEvents LAB_SXX101 As Label
-    Friend WithEvents LAB_A12 As Label
-    Friend WithEvents LAB_L105 As Label
-    Friend WithEvents LAB_DX102 As Label
-    Friend WithEvents LAB_IX101 As Label
-    Friend WithEvents LAB_DX107 As Label
-    Friend WithEvents LAB_FY100 As Label
-    Friend WithEvents CBX_CorrugatedSheetName As ComboBox
-    Friend WithEvents LAB_DX109 As Label
-    Friend WithEvents LAB_FY104 As Label
-    Friend WithEvents LAB_FY103 As Label
-    Friend WithEvents LAB_PERM1 As Label
-    Friend WithEvents LAB_S703 As Label
-    Friend WithEvents LAB_S701 As Label
-    Friend WithEvents LAB_S700 As Label
-    Friend WithEvents Label7 As Label
-    Friend WithEvents LAB_L31 As Label
-    Friend WithEvents LAB_AL704 As Label
-    Friend WithEvents LAB_AL702 As Label
-    Friend WithEvents LAB_AL701 As Label
-    Friend WithEvents LAB_AL700 As Label
-    Friend WithEvents LAB_IL702 As Label
-    Friend WithEvents LAB_IL701 As Label
-    Friend WithEvents LAB_IL700 As Label
-    Friend WithEvents LAB_S704 As Label
-    Friend WithEvents LAB_S705 As Label
-    Friend WithEvents LAB_AL705 As Label
-    Friend WithEvents LAB_Fc3 As Label
-    Friend WithEvents LAB_SXL10 As Label
 
     ''' <summary>
     ''' Indexed by LST.SelectedIndex, so its order must match the order of the items in LST.
     ''' </summary>
-    Dim MyW1() As MOD_Walls.Wall
 
     ''' <summary>
     ''' Tooltip texts of the soldier-pile gallery, captured before any items are removed. Its upper
     ''' bound is the original item count minus one.
     ''' </summary>
     Dim WtypeDES() As String
-    Dim P3 As MOD_3D_Project.Project3D_Deep
 
     ''' <summary>
     ''' Fills every unit label from the project's unit system. Per-length units are built as

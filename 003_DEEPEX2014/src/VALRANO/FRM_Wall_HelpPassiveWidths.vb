@@ -1,6 +1,6 @@
 Imports System.Xml
 
-Namespace VALRANO
+Namespace DEEPEX2014
 ''' <summary>
 ''' Help window for spacing and load widths. The parameterless constructor shows it modally itself;
 ''' the other constructor only builds it.

@@ -2,7 +2,7 @@ Imports System.ComponentModel
 Imports System.Data.OleDb
 
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public Class FRM_Wizard
     Inherits System.Windows.Forms.Form
 

@@ -6,7 +6,7 @@ Imports System.Data.OleDb
 Imports OpenTK.Input
 
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class FRM_femOn3D
     Dim v1(1) As Integer
     Dim vM(1) As Integer

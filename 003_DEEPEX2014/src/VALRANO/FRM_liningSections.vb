@@ -1,6 +1,6 @@
 Imports correlationControl
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Friend Class FRM_liningSections
     Inherits System.Windows.Forms.Form
 
@@ -8,48 +8,7 @@ Partial Friend Class FRM_liningSections
     ''' Working list of sections edited by this window. LST shows the same items in the same order,
     ''' and every handler maps LST.SelectedIndex straight onto an index here.
     ''' </summary>
-    Dim liningstemp As List(Of LiningSection)
 
-    Friend WithEvents LST As System.Windows.Forms.ListBox
-    Private WithEvents TXT_Name As Elegant.Ui.TextBox
-    Private WithEvents GAL_Linings As Elegant.Ui.Gallery
-    Friend WithEvents DrawWindow As System.Windows.Forms.PictureBox
-    Friend WithEvents EfgGroupBox8 As System.Windows.Forms.GroupBox
-    Friend WithEvents GroupBox11 As System.Windows.Forms.GroupBox
-    Private WithEvents TXT_EAlining As Elegant.Ui.TextBox
-    Private WithEvents TXT_EIlining As Elegant.Ui.TextBox
-    Friend WithEvents CVP As correlationControl.CorrelationValuePicker
-    Friend WithEvents CBX_BEAM_TYPE As System.Windows.Forms.ComboBox
-    Private WithEvents CBX_ribMat As Elegant.Ui.ComboBox
-    Friend WithEvents CBX_SteelSection As System.Windows.Forms.ComboBox
-    Friend WithEvents TXT_AngleRib As System.Windows.Forms.TextBox
-    Private WithEvents TXT_ribYc As Elegant.Ui.TextBox
-    Private WithEvents TXT_RibS As Elegant.Ui.TextBox
-    Friend WithEvents PCBX_rib As System.Windows.Forms.PictureBox
-    Friend WithEvents GRB_UnbracedL As System.Windows.Forms.GroupBox
-    Friend WithEvents PAN_LU As System.Windows.Forms.Panel
-    Private WithEvents TXT_Luy As Elegant.Ui.TextBox
-    Private WithEvents TXT_Lux As Elegant.Ui.TextBox
-    Private WithEvents TXT_Lub As Elegant.Ui.TextBox
-    Friend WithEvents CBX_LengthRib As System.Windows.Forms.ComboBox
-    Friend WithEvents GRB_Lagging As System.Windows.Forms.GroupBox
-    Friend WithEvents Panel3LAG As System.Windows.Forms.Panel
-    Friend WithEvents CBX_MatTimber As System.Windows.Forms.ComboBox
-    Private WithEvents TXT_Tlagging As Elegant.Ui.TextBox
-    Friend WithEvents CHK_UseLagging As System.Windows.Forms.CheckBox
-    Friend WithEvents CBX_LagPos As System.Windows.Forms.ComboBox
-    Private WithEvents TXT_rib_EAlining As Elegant.Ui.TextBox
-    Private WithEvents TXT_rib_EIlining As Elegant.Ui.TextBox
-    Friend WithEvents CBX_CorrugatedSheetName As System.Windows.Forms.ComboBox
-    Friend WithEvents CBX_COR_TYPE As System.Windows.Forms.ComboBox
-    Friend WithEvents CBX_COR_MomentCalcType As System.Windows.Forms.ComboBox
-    Friend WithEvents TXT_BoltFu As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_BoltArea As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_BoltDiam As System.Windows.Forms.TextBox
-    Friend WithEvents CBX_Bolts As System.Windows.Forms.ComboBox
-    Friend WithEvents ErrorProvider1 As System.Windows.Forms.ErrorProvider
-    Friend WithEvents PAN_FIBER As System.Windows.Forms.Panel
-    Friend WithEvents CHK_UseFiber As System.Windows.Forms.CheckBox
 
     Private Sub TXT_COR_BoltOpenV_Validated(sender As Object, e As EventArgs) Handles TXT_COR_BoltOpenV.Validated
         ErrorProvider1.SetError(DirectCast(sender, Control), "")

@@ -1,11 +1,11 @@
-Imports VALRANO.GeometryLib
+Imports DEEPEX2014.GeometryLib
 Imports MathNet.Numerics
 Imports MathNet.Numerics.LinearAlgebra
-Imports VALRANO.dxSectionTriangulator.GeometricPrimitives
-Imports VALRANO.MOD_SheetPiles
-Imports VALRANO.MOD_Materials.StructuralMaterials
+Imports DEEPEX2014.dxSectionTriangulator.GeometricPrimitives
+Imports DEEPEX2014.MOD_SheetPiles
+Imports DEEPEX2014.MOD_Materials.StructuralMaterials
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public Class FRM_linings
     Inherits System.Windows.Forms.Form
 
@@ -333,7 +333,7 @@ Partial Public Class FRM_linings
             Dim xR As New RCsolver
             Dim nSec As Integer = MyW1(nLST).Diaphragm.GetUpperBound(0)
             Dim RCSEC(nSec) As ConcreteSection
-            Dim ConcCode As Integer = Project3D.DesignSections(VALRANO.nDesignSection).ConcCodeIndex
+            Dim ConcCode As Integer = Project3D.DesignSections(DEEPEX2014.nDesignSection).ConcCodeIndex
             ' The class index chooses the mode argument, passed as 0, 1, 2 or 4. Every class not
             ' listed gets 4.
             Select Case MyW1(nLST).WallTypeClassIndex

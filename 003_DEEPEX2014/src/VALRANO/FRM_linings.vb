@@ -13,7 +13,7 @@ Imports Networker
 Imports Networker.MyRestCalls
 Imports System.Net.Http
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public Class FRM_linings
     Inherits System.Windows.Forms.Form
 

@@ -1,60 +1,22 @@
 Imports Elegant.Ui
 Imports MathNet.Numerics.Integration.DoubleExponentialTransformation
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public Class FRM_linings
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
     ''' Array of walls. The handlers read and write only the element at nLST.
     ''' </summary>
-    Private MyW1() As Wall
 
     ''' <summary>
     ''' Index into MyW1 read by every handler here; it must point at an existing wall before any
     ''' radio or combo event can fire.
     ''' </summary>
-    Private nLST As Integer
 
-    Friend WithEvents GRB_UserBeams As System.Windows.Forms.GroupBox
-    Friend WithEvents PBX_WallType As System.Windows.Forms.PictureBox
-    Friend WithEvents PictureBox3 As System.Windows.Forms.PictureBox
-    Friend WithEvents TabControl2 As System.Windows.Forms.TabControl
-    Friend WithEvents TabPage_Lag As System.Windows.Forms.TabPage
-    Private WithEvents RB_SoldierPile As Elegant.Ui.RadioButton
-    Private WithEvents BTN_Edit_RT_Wall As Elegant.Ui.Button
-    Private WithEvents TXT_Lb As Elegant.Ui.TextBox
-    Private WithEvents TXT_NRtop As Elegant.Ui.TextBox
-    Private WithEvents TXT_AsBot As Elegant.Ui.TextBox
-    Private WithEvents TXT_AsTop As Elegant.Ui.TextBox
-    Private WithEvents CBX_Rbot As Elegant.Ui.ComboBox
-    Private WithEvents CBX_Rtop As Elegant.Ui.ComboBox
-    Private WithEvents TXT_NRbot As Elegant.Ui.TextBox
-    Private WithEvents TXT_Cbot As Elegant.Ui.TextBox
-    Private WithEvents TXT_Bf As Elegant.Ui.TextBox
-    Private WithEvents TXT_RV_sV As Elegant.Ui.TextBox
-    Private WithEvents TXT_RV_As As Elegant.Ui.TextBox
-    Private WithEvents CBX_Rv As Elegant.Ui.ComboBox
-    Private WithEvents CHK_IsSpiral As Elegant.Ui.CheckBox
-    Private WithEvents TXT_RV_sH As Elegant.Ui.TextBox
-    Friend WithEvents CBX_SteelSection As System.Windows.Forms.ComboBox
-    Friend WithEvents CBX_SoldierPile1 As System.Windows.Forms.ComboBox
-    Friend WithEvents GRB_PileOffset As System.Windows.Forms.GroupBox
-    Friend WithEvents ImageList2 As System.Windows.Forms.ImageList
-    Friend WithEvents PAN_ConcreteRect As System.Windows.Forms.Panel
-    Friend WithEvents CBX_CMB_Section As System.Windows.Forms.ComboBox
-    Friend WithEvents Panel_RightReinforcement As System.Windows.Forms.Panel
-    Friend WithEvents CBX_COMB_MAN As System.Windows.Forms.ComboBox
-    Friend WithEvents CBX_SheetPile1A As System.Windows.Forms.ComboBox
-    Friend WithEvents ImageList1 As System.Windows.Forms.ImageList
 
 
     '***************************WALL TYPES INDEX NUMBERS********************************************************
-    Public Const WALL_TYPE_SecantPile_Steel_Pipes_Filled As Integer = 10
-    Public Const WALL_TYPE_SecantPile_UnreinforcedConcrete As Integer = 11
-    Public Const WALL_TYPE_SecantPile_Steel_DoubleChannels As Integer = 12
-    Public Const WALL_TYPE_SecantPile_Steel_SingleChannel As Integer = 13
-    Public Const WALL_TYPE_TangentPile_ReinforcedConcrete As Integer = 14
     '************************************************************************************************************
 
     Private Sub CBX_Rtop_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles CBX_Rtop.SelectedIndexChanged

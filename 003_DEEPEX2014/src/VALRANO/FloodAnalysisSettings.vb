@@ -1,5 +1,5 @@
-Namespace VALRANO
-    Module MOD_FloodLoads
+Namespace DEEPEX2014
+    Public Module MOD_FloodLoads
         Public Class FloodLoadCalculatorASCE7
             Public Shared Sub CalculateFloodPressuresOnWallSide(ByRef DS As DesignSection, ByRef MyN As Integer, ByRef Windex As Integer, ByRef Wres As WallResults, ByRef tempCASE As SoilCodeCase, ByRef WSEC() As Wall, ByVal Standardize As Boolean, ByVal StandardFactor As Double, ByVal AddToWavePressures As Boolean, ByVal DoNotAmplifyFlowLoads As Boolean, ByRef MyXML As MyXML_Result)
                 'Calculate water flood pressures on wall

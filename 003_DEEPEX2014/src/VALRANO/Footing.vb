@@ -1,11 +1,11 @@
 Imports System.Xml
-Imports VALRANO.MOD_Math
-Imports VALRANO.MOD_LoadGroup
+Imports DEEPEX2014.MOD_Math
+Imports DEEPEX2014.MOD_LoadGroup
 Imports System.Runtime.InteropServices
-Imports VALRANO.MOD_SlabStrip
+Imports DEEPEX2014.MOD_SlabStrip
 
-Namespace VALRANO
-Partial Friend Module MOD_Footings
+Namespace DEEPEX2014
+Partial Public Module MOD_Footings
 
     Partial Public Class Footing
         ''' <summary>

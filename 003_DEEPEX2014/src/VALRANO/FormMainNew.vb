@@ -15,7 +15,7 @@ Imports MOD_Tunnels
 
 #End Region
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public Class FormMainNew
     Inherits System.Windows.Forms.UserControl
 
@@ -283,35 +283,6 @@ Partial Public Class FormMainNew
 
 #Region "Menus"
 
-    Friend WithEvents X As System.Windows.Forms.StatusBarPanel
-    Friend WithEvents Y As System.Windows.Forms.StatusBarPanel
-    Friend WithEvents STB As System.Windows.Forms.StatusBar
-    Friend WithEvents Command As System.Windows.Forms.StatusBarPanel
-    Friend WithEvents MouseIsOver As System.Windows.Forms.StatusBarPanel
-    Friend WithEvents ExcavationMenu As System.Windows.Forms.ContextMenu
-    Friend WithEvents MenuItem1 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem2 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem3 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem4 As System.Windows.Forms.MenuItem
-    Friend WithEvents Stage As System.Windows.Forms.StatusBarPanel
-    Friend WithEvents SupportMenu As System.Windows.Forms.ContextMenu
-    Friend WithEvents WallMenu As System.Windows.Forms.ContextMenu
-    Friend WithEvents MenuItem9 As System.Windows.Forms.MenuItem
-    Friend WithEvents BoringsMenu As System.Windows.Forms.ContextMenu
-    Friend WithEvents ActivateSupport As System.Windows.Forms.MenuItem
-    Friend WithEvents DeactivateSupport As System.Windows.Forms.MenuItem
-    Friend WithEvents EditSupport As System.Windows.Forms.MenuItem
-    Friend WithEvents PrestressSupport As System.Windows.Forms.MenuItem
-    Friend WithEvents Menu6 As System.Windows.Forms.MenuItem
-    Friend WithEvents Menu7 As System.Windows.Forms.MenuItem
-    Friend WithEvents ActivateFromStage As System.Windows.Forms.MenuItem
-    Friend WithEvents DeactivateFromStage As System.Windows.Forms.MenuItem
-    Friend WithEvents ActivateBeforeStage As System.Windows.Forms.MenuItem
-    Friend WithEvents DeactivateBeforeStage As System.Windows.Forms.MenuItem
-    Friend WithEvents ActivateAllStages As System.Windows.Forms.MenuItem
-    Friend WithEvents DeactivateAllStages As System.Windows.Forms.MenuItem
-    Friend WithEvents Menu8 As System.Windows.Forms.MenuItem
-    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
 
 #End Region
 

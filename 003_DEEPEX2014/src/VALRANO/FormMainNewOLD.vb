@@ -1,19 +1,19 @@
 #Region "Imports"
 
 Imports System.Math
-Imports VALRANO.MOD_Groundwater
-Imports VALRANO.MOD_SoilProperties
+Imports DEEPEX2014.MOD_Groundwater
+Imports DEEPEX2014.MOD_SoilProperties
 Imports DeepExCloud
 Imports DeepExLinkCsharp
 Imports DevExpress.Utils.Drawing
 Imports System.Text.Json
-Imports VALRANO.DeepCommandManager
+Imports DEEPEX2014.DeepCommandManager
 Imports DeepExCloud.APIC
 
 #End Region
 
 #Region "Test class"
-Namespace VALRANO
+Namespace DEEPEX2014
 #End Region
 
 Partial Public Class FormMainNew

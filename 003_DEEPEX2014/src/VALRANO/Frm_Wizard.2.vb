@@ -1,44 +1,10 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public Class FRM_Wizard
     Inherits System.Windows.Forms.Form
 
-    Dim GetValues As Boolean
-    Public MyProblemType As Integer
 
-    Public Const ProblemType_TieredWall As Integer = 13
-    Public Const ProblemType_QuayWall As Integer = 14
-    Public Const ProblemType_QuayWallSegmental As Integer = 15
-    Public Const ProblemType_MSE_PrecastPanels As Integer = 18
-    Public Const ProblemType_QuayWall_WaveBarrier As Integer = 19
-    Public Const ProblemType_BreakwaterWall As Integer = 25
 
-    Friend WithEvents RB_Paratie As Elegant.Ui.RadioButton
-    Friend WithEvents RB_AnalysisBoth As Elegant.Ui.RadioButton
-    Friend WithEvents RB_Conventional As Elegant.Ui.RadioButton
-    Friend WithEvents GRB_Toe As System.Windows.Forms.GroupBox
-    Friend WithEvents CHK_CircularWalers As System.Windows.Forms.CheckBox
-    Friend WithEvents GAL_PROB_TYPE As Elegant.Ui.Gallery
-    Friend WithEvents CBX_SPTS As Elegant.Ui.ComboBox
-    Friend WithEvents PAN_NL As System.Windows.Forms.Panel
-    Friend WithEvents PAN_LEM_NL As System.Windows.Forms.Panel
-    Friend WithEvents Panel8 As System.Windows.Forms.Panel
-    Friend WithEvents GRB_StrutOpt As System.Windows.Forms.GroupBox
-    Friend WithEvents RB_FEM As Elegant.Ui.RadioButton
-    Friend WithEvents CBX_RT_WALL As System.Windows.Forms.ComboBox
-    Friend WithEvents CBX_NATURAL_SOIL As System.Windows.Forms.ComboBox
-    Friend WithEvents CBX_BASE_SOIL As System.Windows.Forms.ComboBox
-    Friend WithEvents CBX_RELIEF_SOIL As System.Windows.Forms.ComboBox
-    Friend WithEvents CBX_FILL As System.Windows.Forms.ComboBox
-    Friend WithEvents CHK_MOORING_IGNORE As System.Windows.Forms.CheckBox
-    Friend WithEvents PAN_MOORING As System.Windows.Forms.Panel
-    Friend WithEvents PAN_FE_FULL As System.Windows.Forms.Panel
-    Friend WithEvents CHK_IgnoreHoop As System.Windows.Forms.CheckBox
-    Friend WithEvents CHK_CircWallInSequence As System.Windows.Forms.CheckBox
-    Friend WithEvents CHK_TreatWallAsLagging As System.Windows.Forms.CheckBox
 
-    Friend WithEvents CBX_MSE_R_SECTION As System.Windows.Forms.ComboBox
-    Friend WithEvents CBX_MSE_R_TYPE As System.Windows.Forms.ComboBox
-    Friend WithEvents CBX_MSE_BACK As System.Windows.Forms.ComboBox
 
     ''' <summary>
     ''' Index 0 of the soil list is never shown, so picker position = soil index - 1. At least one

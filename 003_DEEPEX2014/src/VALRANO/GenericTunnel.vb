@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 ''' <summary>
 ''' Tunnel whose cross-section is split into excavation areas, with an external and an internal
 ''' lining ring. Coordinates held in TunnelSection are local to (xc, yc) and are shifted by the

@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 ''' <summary>
 ''' Rectangular beam section of width W and height H, turned by angle radians about the beam axis.
 ''' Each call builds one mesh with a section at both ends.

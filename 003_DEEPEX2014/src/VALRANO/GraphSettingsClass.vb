@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 ''-------------------------------------------------------------
 '' Viewer: Classe per impostare le caratteristiche del grafico
 ''-------------------------------------------------------------

@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 ''' <summary>
 ''' Base for beam section drawers. Unless overridden, both methods return 0 instead of a mesh.
 ''' </summary>

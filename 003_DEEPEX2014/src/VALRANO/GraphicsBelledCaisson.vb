@@ -1,5 +1,5 @@
 Imports System.Drawing
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class GraphicsBelledCaisson
     Inherits Graphics2D
 

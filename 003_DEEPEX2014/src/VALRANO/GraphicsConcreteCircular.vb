@@ -1,5 +1,5 @@
 Imports System.Drawing
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class GraphicsConcreteCircular
     Inherits Graphics2D
 

@@ -1,7 +1,7 @@
 Imports System.Drawing
 Imports System.Windows.Forms
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Class GraphicsPerformer
 
     Private Lfree As Single

@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class InclinationFitting
     ''' <summary>
     ''' Returns one curvature per reading, in the order of z. z and ux must have the same length and

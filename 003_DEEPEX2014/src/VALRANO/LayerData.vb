@@ -1,11 +1,11 @@
 #Region "Imports"
 
-Imports VALRANO.ModMain
-Imports VALRANO.ModBorings
+Imports DEEPEX2014.ModMain
+Imports DEEPEX2014.ModBorings
 
 #End Region
 
-Namespace VALRANO
+Namespace DEEPEX2014
 
 Public Class LayerData : Inherits Form
 

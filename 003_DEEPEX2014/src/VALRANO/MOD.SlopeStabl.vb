@@ -1,54 +1,16 @@
 Option Strict Off
 Imports System.Math
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_SlopeStabl
     Partial Public Class SlidingSurface
-        Public Slices() As SlopeSlice
-        Public YlimMIN As Double
-        Public YlimMax As Double
-
-        Public FSrot As Double
-        Public FSrotExists As Boolean ' used in optimization functions to detect if FSrot is already computed  [2021.04.21]
-        Public FSx As Double
-        Public DR_Side As Integer 'OutOfSlope
-        Public Mexternal As Double 'Twisting momemnts of some extra forces Lik supports of anchors/nails
-        Public MexternalLOADS As Double 'Twisting momemnts of some extra forces Like surface Loads
-        Public MexternalEQK As Double 'Twisting moments for EQK Loads
-        Public MexternalVerticalEndsDR As Double 'Twisting moments for vertical ends (DR_seismic)
-        Public MexternalVerticalEndsRES As Double 'Twisting moments for vertical ends (DR_seismic)
-        Public MexternalSupports As Double 'Twisting moments of nails/anchors
-        Public MexternalWalls As Double 'Twisting moments of walls
-        Public SUM_DE As Double
-        Public NailForces As Double()
-        Public NailForcesMOB As Double()
-        Public NailXint As Double()
-        Public NailZint As Double()
-        Public NailIint As Double()
-        Public NailT As Double()
-
-        Public NailTC(,) As Double
-        Public OptionIncludeWaterOnSides As Boolean
-        Public OptionIncludeMomentsOnLoads As Boolean
-        Public OptionCalculateExternalMoments As Boolean
 
 
-        Public R As Double
-        Public Act_Angle As Double
-        Public Pas_Angle As Double
-        Public BLK1 As Dpoint
-        Public BLK2 As Dpoint
-        Public SoilNailMassLine As SurfaceLine
 
-        Public Zcrack As Double
-        Public TypeDescribe As String
+
+
 
         'Stresses
-        Public SoilRForces() As Double
-        Public SoilRXint() As Double
-        Public SoilRZint() As Double
-        Public SoilRIint() As Double
-        Public SoilNailMobFactor As Double
 
 
         Sub Draw_SlipSlices(ByRef g As Graphics, ByRef S As SlidingSurface,

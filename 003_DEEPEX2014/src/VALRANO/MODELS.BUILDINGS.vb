@@ -1,30 +1,14 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_Buildings
 
 
     Partial Public Class BuildingWall
-        Public H As Double
-        Public T As Double
-        Public Type As Integer
-        Public xb1 As Double
-        Public yb1 As Double
-        Public xb2 As Double
-        Public yb2 As Double
-        Public zb As Double
-        Public W As Double
         ''' <summary>
         ''' Indexed by MyN in the drawing routines; an index beyond the end uses the last entry.
         ''' </summary>
-        Public IsActive() As Boolean
-        Public DENS As Double
-        Public MyColor As Color
-        Public PERcentOpen As Double
         '
-        Public USE_MAT As Boolean 'USE HEAD/INVERT LEVEL MATERIAL
-        Public MAT As MOD_Materials.StructuralMaterial
         '
         'LOADS
-        Public LoadsType As Integer
 
         'EVALUATES INDICES to SINGLE PILE LOAD
         'IF LoadsType = 1 Then
@@ -34,17 +18,9 @@ Partial Module MOD_Buildings
         'K = This%Load_K
         'END IF
 
-        Public Load_I As Integer
-        Public Load_J As Integer
-        Public Load_K As Integer
-        Public Load_Index As Integer
         '
         'CHOOSEN BY THE USER
-        Public IsLocationType As Integer
-        Public LoadBearingType As Integer
         '
-        Public eCrit As Double
-        Public MatCritIndex As Integer 'refference to critical crack index
 
         Public Sub Draw_Rotated(ByRef MyN1 As Integer, ByRef g As Graphics, ByRef MyG As MODgraphs.GraphSetting,
                                 ByRef SCLx As Double, ByRef SCLz As Double, ByRef Xo As Integer, ByRef Zo As Integer, ByRef DrawWithinLimits As Boolean,

@@ -1,21 +1,21 @@
-Imports VALRANO.MOD_WaleSegmentWizard
-Imports VALRANO.MOD_Wales3D
+Imports DEEPEX2014.MOD_WaleSegmentWizard
+Imports DEEPEX2014.MOD_Wales3D
 Imports MathNet.Numerics
 Imports MathNet.Numerics.LinearAlgebra
-Imports VALRANO.MOD_Struts3D
+Imports DEEPEX2014.MOD_Struts3D
 Imports GeometryLibNet
-Imports VALRANO.MOD_XSectionSketch
+Imports DEEPEX2014.MOD_XSectionSketch
 Imports System.Math
-Imports VALRANO.ModBorings
-Imports VALRANO.MOD_SequenceAssignment
+Imports DEEPEX2014.ModBorings
+Imports DEEPEX2014.MOD_SequenceAssignment
 Imports netDxf.Units
-Imports VALRANO.MOD_CA
-Imports VALRANO.MOD_Materials
-Imports VALRANO.MOD_BoringClass
-Imports VALRANO.MOD_ExtrudedStructure
-Imports VALRANO.MOD_BRACINGLINE
+Imports DEEPEX2014.MOD_CA
+Imports DEEPEX2014.MOD_Materials
+Imports DEEPEX2014.MOD_BoringClass
+Imports DEEPEX2014.MOD_ExtrudedStructure
+Imports DEEPEX2014.MOD_BRACINGLINE
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_3D_Project
 
 

@@ -1,49 +1,28 @@
 Imports RenveVoLink
-Namespace VALRANO
+Namespace DEEPEX2014
     Partial Module MOD_3D_Project
         Partial Public Class Project3D_Deep
 
 
 
-            Public Surfaces3D As List(Of Surface3D)
-
-            Public Water3D As List(Of Surface3D)
-
-            Public WallSections() As Wall
-
-            Public Tiebacks() As Tieback
-
-            Public UtilityNetworks As List(Of UtilityNetwork)
-
-            Public Buildings As List(Of Building)
-
-            Public Footings As List(Of Footing)
-
-            Public Borings As List(Of Boring)
-            Public Soils As List(Of Soil)
-
-            Public UniformAreaSurcharges As List(Of UniformAreaSurcharge)
-
-            Public HydraulicStruts As List(Of HydraulicStrut)
-
-            Public HydraulicWalers As List(Of HydraulicWale)
 
 
-            Public TimberStrutSections As List(Of TimberSection)
-            Public TimberWalerSections As List(Of TimberSection)
-
-            Public GeneralInfo As ProjectInformation
-
-            Public GeoSections As List(Of CrossSectionPlan)
-
-            Public BasementWalls As List(Of BasementWall)
 
 
-            Public SupportElementGroups As List(Of SupportElementGroup)
 
-            Public FEM3d_stageproperties As List(Of FEM3D_Stage_properties)
-            Public FEM3D_modelproperties As FEM3D_Model_properties
-            Public SoilZones3D As List(Of SoilZone3D)
+
+
+
+
+
+
+
+
+
+
+
+
+
 
             ''' <summary>
             ''' Inserts a stage at MyN into each staged collection and a blank entry into
@@ -155,7 +134,7 @@ Namespace VALRANO
             ''' rectangular concrete, facing and slurry walls use W/2, and diaphragm walls use S/2.
             ''' Other types and unknown tags give 0; W = 3 gives 1.5.
             ''' </summary>
-            Public Function WallItemOffset(ByRef WL As WallItemDx)
+            Public Function WallItemOffset(ByRef WL As DeepExLink.WallItemDx)
                 Dim WallOffset As Double = 0.0#
                 Dim DS = Wall.ReturnFromTag(Me.WallSections, WL.SectionTag)
                 If Not DS Is Nothing Then

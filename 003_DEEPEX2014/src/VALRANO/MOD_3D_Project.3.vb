@@ -1,20 +1,16 @@
-Imports VALRANO.MOD_WaleSections
-Imports VALRANO.MOD_WaleSegmentWizard
-Imports VALRANO.MOD_Struts3D
-Imports VALRANO.MOD_Wales3D
-Imports VALRANO.MOD_Materials
-Imports VALRANO.MOD_BoringClass
-Imports VALRANO.MOD_ExtrudedStructure
-Imports VALRANO.ModBorings
-Namespace VALRANO
+Imports DEEPEX2014.MOD_WaleSections
+Imports DEEPEX2014.MOD_WaleSegmentWizard
+Imports DEEPEX2014.MOD_Struts3D
+Imports DEEPEX2014.MOD_Wales3D
+Imports DEEPEX2014.MOD_Materials
+Imports DEEPEX2014.MOD_BoringClass
+Imports DEEPEX2014.MOD_ExtrudedStructure
+Imports DEEPEX2014.ModBorings
+Namespace DEEPEX2014
 Partial Module MOD_3D_Project
     Partial Public Class Project3D_Deep
 
-        Public ExtrudedStructures As List(Of ExtrudedStructure)
 
-        Public Concrete() As StructuralMaterial
-        Public Steel() As StructuralMaterial
-        Public RebarSteel() As StructuralMaterial
 
 
 

@@ -1,65 +1,53 @@
-Imports VALRANO.MOD_Staging
-Imports VALRANO.MOD_DesignSectionClass
-Imports VALRANO.MOD_Struts3D
-Imports VALRANO.MOD_Anchors3D
-Imports VALRANO.MOD_WallPerimeters
-Imports VALRANO.MOD_Wales3D
-Imports VALRANO.MOD_Slabs3D
-Imports VALRANO.MOD_Draw2DPlan
-Imports VALRANO.MOD_NodeClass
-Imports VALRANO.MOD_Perimeters3D
+Imports DEEPEX2014.MOD_Staging
+Imports DEEPEX2014.MOD_DesignSectionClass
+Imports DEEPEX2014.MOD_Struts3D
+Imports DEEPEX2014.MOD_Anchors3D
+Imports DEEPEX2014.MOD_WallPerimeters
+Imports DEEPEX2014.MOD_Wales3D
+Imports DEEPEX2014.MOD_Slabs3D
+Imports DEEPEX2014.MOD_Draw2DPlan
+Imports DEEPEX2014.MOD_NodeClass
+Imports DEEPEX2014.MOD_Perimeters3D
 
-Imports VALRANO.MOD_UpperLowerPressures
-Imports VALRANO.MOD_Loaders
-Imports VALRANO.MOD_3Dpressure
-Imports VALRANO.MOD_PressureArrows
+Imports DEEPEX2014.MOD_UpperLowerPressures
+Imports DEEPEX2014.MOD_Loaders
+Imports DEEPEX2014.MOD_3Dpressure
+Imports DEEPEX2014.MOD_PressureArrows
 
 
-Imports VALRANO.MOD_DrawProjects
-Imports VALRANO.MOD_3D_View
-Imports VALRANO.MOD_3D_ProjectOutputs
-Imports VALRANO.MOD_StartendPoints
+Imports DEEPEX2014.MOD_DrawProjects
+Imports DEEPEX2014.MOD_3D_View
+Imports DEEPEX2014.MOD_3D_ProjectOutputs
+Imports DEEPEX2014.MOD_StartendPoints
 
 Imports System.Windows.Forms
 Imports MathNet.Numerics
-Imports VALRANO.MOD_BaseSelector
-Imports VALRANO.MOD_Board
-Imports VALRANO.MOD_Cylinder
+Imports DEEPEX2014.MOD_BaseSelector
+Imports DEEPEX2014.MOD_Board
+Imports DEEPEX2014.MOD_Cylinder
 
 
-Imports VALRANO.MOD_SteelConnectionInstance
-Imports VALRANO.MOD_FrameStrut
+Imports DEEPEX2014.MOD_SteelConnectionInstance
+Imports DEEPEX2014.MOD_FrameStrut
 Imports Newtonsoft.Json
-Imports VALRANO.MOD_JSON_3D
+Imports DEEPEX2014.MOD_JSON_3D
 
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_3D_Project
 
 
     Partial Public Class Project3D_Deep
 
 
-    Public D3_Levels() As Double
 
 
-    Public LowestStageLevels As List(Of Double)
-
-    Public Struts3D As List(Of Strut3DD)
-    Public Anchors3D As List(Of Anchor3D)
-    Public WallPerimeters As List(Of WallPerimeter)
-    Public Perimeters3D As List(Of Perimeter3D)
-    Public Slabs3D As List(Of Slab3D)
 
 
-    Public WaleSegments As List(Of WaleSegment)
 
-    Public NODES As List(Of NODE)
-    Public NODES_VAR As List(Of NODE_VAR)
 
-    Public SteelConnections As List(Of SteelConnectionInstance)
 
-        Public DesignSections() As DesignSection
+
 
         ''' <summary>
         ''' Remaps one wall perimeter after nodes or perimeters were renumbered. iOriginal,

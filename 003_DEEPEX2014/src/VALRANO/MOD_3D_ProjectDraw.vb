@@ -4,7 +4,7 @@ Option Explicit On
 Imports ValriLix
 
 #End Region
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_3D_ProjectDraw
 
     Partial Public Class ProjectPlanDraw

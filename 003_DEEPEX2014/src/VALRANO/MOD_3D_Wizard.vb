@@ -1,16 +1,16 @@
 Imports System.Math
-Imports VALRANO.GEOMETRY
-Imports VALRANO.MOD_3D_Wizard.WizardRenveVo3D
-Imports VALRANO.MOD_3D_Project
-Imports VALRANO.MOD_NodeClass
-Imports VALRANO.MOD_Waler3D
-Imports VALRANO.MOD_Wales3D
-Imports VALRANO.MOD_Struts3D
+Imports DEEPEX2014.GEOMETRY
+Imports DEEPEX2014.MOD_3D_Wizard.WizardRenveVo3D
+Imports DEEPEX2014.MOD_3D_Project
+Imports DEEPEX2014.MOD_NodeClass
+Imports DEEPEX2014.MOD_Waler3D
+Imports DEEPEX2014.MOD_Wales3D
+Imports DEEPEX2014.MOD_Struts3D
 Imports netDxf.Entities
-Imports VALRANO.MOD_Draw2DPlan
-Imports VALRANO.MOD_WallPerimeters
+Imports DEEPEX2014.MOD_Draw2DPlan
+Imports DEEPEX2014.MOD_WallPerimeters
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_3D_Wizard
     Partial Public Class WizardRenveVo3D
         ''' <summary>

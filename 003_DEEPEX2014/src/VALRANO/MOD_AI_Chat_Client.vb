@@ -3,11 +3,11 @@ Imports System.Net
 Imports System.Text
 Imports System.Text.Json
 Imports System.Text.Json.Serialization
-Imports VALRANO
+Imports DEEPEX2014
 Imports System.Threading
 Imports System.Net.Http
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class MOD_AI_Chat_Client
 
 

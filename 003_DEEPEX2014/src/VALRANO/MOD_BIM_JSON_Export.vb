@@ -1,10 +1,10 @@
 Imports System.Text
-Imports VALRANO.MOD_TimberSections
+Imports DEEPEX2014.MOD_TimberSections
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_BIM_JSON_Export
 
-    Partial Public Class ExportRenveVo3DtoJSONBIM
+    Partial Public Class ExportDeepEX3DtoJSONBIM
 
         ''' <summary>
         ''' These are shared across calls, so profiles collected here accumulate until they are
@@ -274,18 +274,18 @@ Partial Module MOD_BIM_JSON_Export
             Select Case ReinforcementDetail
 
                 ' Only the beam is written. rebarIds stays empty.
-                Case ExportRenveVo3DtoJSONBIM.ReinforcementDetailLevel.None
+                Case ExportDeepEX3DtoJSONBIM.ReinforcementDetailLevel.None
 
                     ' No reinforcement elements
 
-                Case ExportRenveVo3DtoJSONBIM.ReinforcementDetailLevel.Descriptive
+                Case ExportDeepEX3DtoJSONBIM.ReinforcementDetailLevel.Descriptive
 
                     ' Add essential rebar properties to concrete element
                     result.Append(CreateDescriptiveReinforcementProperties(concreteSection, walerId, entityId))
 
                 ' Bars are laid out over the extended length and the section dimensions computed
                 ' above.
-                Case ExportRenveVo3DtoJSONBIM.ReinforcementDetailLevel.FullyDetailed
+                Case ExportDeepEX3DtoJSONBIM.ReinforcementDetailLevel.FullyDetailed
 
                     result.Append(CreateDetailedWalerReinforcementElements(concreteSection, ConcMatId, placement2ndLevelId,
                                                                contextId, length, sectionDepth, sectionWidth,

@@ -1,16 +1,16 @@
-Imports VALRANO
-Imports VALRANO.MOD_Tools
-Imports VALRANO.Mod_Math
-Imports VALRANO.MOD_SoilCodes
-Imports VALRANO.MOD_SOE
-Imports VALRANO.MOD_WallTemplate
-Imports VALRANO.MOD_Walls
-Imports VALRANO.MOD_ExposedWall
-Imports VALRANO.MODsoils
-Imports VALRANO.MOD_XmlResults
-Imports VALRANO.MOD_BoringClass
+Imports DEEPEX2014
+Imports DEEPEX2014.MOD_Tools
+Imports DEEPEX2014.Mod_Math
+Imports DEEPEX2014.MOD_SoilCodes
+Imports DEEPEX2014.MOD_SOE
+Imports DEEPEX2014.MOD_WallTemplate
+Imports DEEPEX2014.MOD_Walls
+Imports DEEPEX2014.MOD_ExposedWall
+Imports DEEPEX2014.MODsoils
+Imports DEEPEX2014.MOD_XmlResults
+Imports DEEPEX2014.MOD_BoringClass
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_BasalFS
 #Region "Horizontal wall movement (Clough 1990 estimate)"
     ''' <summary>

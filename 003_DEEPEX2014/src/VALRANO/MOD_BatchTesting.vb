@@ -1,7 +1,7 @@
 Imports System.Xml
 
-Namespace VALRANO
-Module MOD_BatchTesting
+Namespace DEEPEX2014
+Public Module MOD_BatchTesting
     Public BatchIsRunningB As Boolean
     Public Class BatchTestResult
         Public MyFolderToBatch As String

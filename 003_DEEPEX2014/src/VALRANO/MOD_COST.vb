@@ -3,7 +3,7 @@ Option Explicit On
 
 Imports System.Xml
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_COST
 
 

@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Module MOD_CPT_LPC_Method
 
     Class CPT_LPC_method

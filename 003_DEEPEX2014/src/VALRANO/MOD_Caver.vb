@@ -1,6 +1,6 @@
 Imports System.Runtime.InteropServices
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Module MOD_Caver
     Public UseCaverEXE As Boolean = True
     ''' <summary>

@@ -1,17 +1,10 @@
 Imports RenveVo
 Imports RenveVo.ConcreteSections
 Imports GeometryLib.Polygons
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_ConcreteDetailSection
  
     Partial Public Class ConcreteDetailedSection
-        Public MyPoly As classPolygonSlice
-        Public PolyBeams As List(Of classPolygonSlice)
-        Public MyRB() As RebarPositioned
-        Public Incline As Double
-        Public Divisions As Integer
-        Public Type As Integer
-        Public IsBeam As Boolean
 
         Sub SetFromGammaSection(ByRef S As ConcreteSection, ByRef Bf As Double, ByRef Tf As Double, ByRef D As Double, ByRef Bw As Double, ByRef IsLeft As Boolean, ByRef OptSetReinforcement As Boolean, ByRef OptReSlice As Boolean)
             '********************************************************************************************************************************

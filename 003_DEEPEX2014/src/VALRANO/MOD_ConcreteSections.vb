@@ -1,55 +1,14 @@
-Imports VALRANO.MOD_Concrete
-Namespace VALRANO
+Imports DEEPEX2014.MOD_Concrete
+Namespace DEEPEX2014
 Partial Module MOD_ConcreteSections
     Partial Public Class ConcreteSection
-        Public Name As String
-        Public Section As String
-        Public MyColor As System.Drawing.Color
 
-        Public E As Double
-        Public Ixx As Double ' inercia segun X
-        Public Iyy As Double ' inercia segun Y
-        Public A As Double   ' area
-        Public Tf As Double
-        Public Tw As Double
-        Public Bf As Double
-        Public Dinside As Double
-        Public H As Double
         ''' <summary>
         ''' Indexed 0 to nLtop, and RSbot likewise 0 to nLbot.
         ''' </summary>
-        Public RStop() As ReinforcementSet
-        Public RSbot() As ReinforcementSet
-        Public UseMultipleLayers As Boolean
         ''' <summary>
         ''' These hold the highest layer index, not the count: 0 means one layer and 2 means three.
         ''' </summary>
-        Public nLtop As Integer
-        Public nLbot As Integer
-        Public W As Double
-        Public Fc As Double
-        Public Fy As Double
-        Public Fall As Double
-        Public Fmax As Double
-        Public Mmax As Double
-        Public Rv As Rebar
-        Public Sv As Double
-        Public Sh As Double
-        Public ConcMatIndex As Integer
-        Public RebarMatIndex As Integer
-        Public TreatAsSlab As Boolean
-        Public UseUserRebars As Boolean
-        Public UserRebars As List(Of ReinforcementLayer)
-        Public Tsection_DefineSideBars As Boolean
-        Public Tsection_RBside As Rebar
-        Public Tsection_RBspace As Double
-        Public Tsection_HasInnerFlangeReinf As Boolean
-        Public Tsection_InnerFlange As ReinforcementLayer
-        Public Tsection_UseWeb2ndLayer As Boolean
-        Public Tsection_Web2ndLayer As ReinforcementLayer
-        Public HasSteelBeams As Boolean
-        Public SteelBMS As List(Of PositionedSteelBeam)
-        Public SteelSecHasConc As Boolean
 
         ''' <summary>
         ''' Reads one section record from Txt, starting at nST, into S. Which fields are present

@@ -2,9 +2,9 @@ Imports DxfDocument = netDxf.DxfDocument
 Imports netDxf.Entities
 
 
-Imports VALRANO.ModMain
-Imports VALRANO.MOD_Graphics
-Namespace VALRANO
+Imports DEEPEX2014.ModMain
+Imports DEEPEX2014.MOD_Graphics
+Namespace DEEPEX2014
 Class liningLatticeBeam
     ' Type of Concrete Vierendeelband Girder'
     ' [-] Base Plate with Bolts, Lower flange spreading, 3 bars
@@ -224,7 +224,7 @@ Class liningLatticeBeam
         Next
     End Sub
 
-    Public Sub ModifyUnits(ByRef U As VALRANO.UnitConversion, ByRef DoRound As Boolean)
+    Public Sub ModifyUnits(ByRef U As DEEPEX2014.UnitConversion, ByRef DoRound As Boolean)
         ModifyUnits_Rebar(d1, U, DoRound)        '' rebar
         ModifyUnits_Rebar(d2, U, DoRound)        '' rebar
         S *= U.D
@@ -396,19 +396,19 @@ Class steelplateLining
         ' The plate is modelled as a rectangle tp deep and ConvLD wide, so A = tp * ConvLD.
         st.bf = Project3D.GeneralInfo.ConvLD                ' width of the steel plate
         st.A = st.D * st.bf
-        st.Sxx = VALRANO.RectSxx(st.bf, st.D)
-        st.Syy = VALRANO.RectSxx(st.D, st.bf)
+        st.Sxx = DEEPEX2014.RectSxx(st.bf, st.D)
+        st.Syy = DEEPEX2014.RectSxx(st.D, st.bf)
 
         st.E = Project3D.Steel(steelId).E
         st.Fy = Project3D.Steel(steelId).Ft(0)
-        st.Ixx = VALRANO.RectIxx(st.bf, st.D)
-        st.Iyy = VALRANO.RectIxx(st.D, st.bf)
+        st.Ixx = DEEPEX2014.RectIxx(st.bf, st.D)
+        st.Iyy = DEEPEX2014.RectIxx(st.D, st.bf)
         st.J = Math.Sqrt(st.Ixx ^ 2 + st.Iyy ^ 2)
         ' Radius of gyration is sqrt(I / A) about each axis.
         st.rX = Math.Sqrt(st.Ixx / st.A)
         st.rY = Math.Sqrt(st.Iyy / st.A)
-        st.Zxx = VALRANO.RectZxx(st.bf, st.D)
-        st.Zyy = VALRANO.RectZxx(st.D, st.bf)
+        st.Zxx = DEEPEX2014.RectZxx(st.bf, st.D)
+        st.Zyy = DEEPEX2014.RectZxx(st.D, st.bf)
         Return st
     End Function
     Public Overrides Sub draw2DSection(ByRef illustration As PictureBox, ByRef graphics As Graphics)

@@ -3,7 +3,7 @@ Option Explicit On
 
 
 Imports System.Math
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_DeepCalculator
 
     Partial Public Class DeepCalculator

@@ -1,12 +1,12 @@
 Imports System.Linq.Expressions
 Imports System.Runtime.Remoting
-Imports VALRANO.MOD_DesignSectionClass
-Imports VALRANO.MOD_SoilCodes
-Imports VALRANO.MOD_StageClass
-Imports VALRANO.MOD_WallResults
+Imports DEEPEX2014.MOD_DesignSectionClass
+Imports DEEPEX2014.MOD_SoilCodes
+Imports DEEPEX2014.MOD_StageClass
+Imports DEEPEX2014.MOD_WallResults
 Imports OpenTK
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_DeepCalculator
 
     ''' <summary>

@@ -3,10 +3,10 @@ Option Explicit On
 Imports VB = Microsoft.VisualBasic
 Imports System.Math
 Imports MathNet.Numerics
-Imports VALRANO.ModMain
+Imports DEEPEX2014.ModMain
 
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_DeepCalculator
 
     '%=====================================================================

@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Module MOD_DeepCalculator
 
     ' Recalculates active earth pressures of the springs for wall inclination and wall friction

@@ -1,6 +1,6 @@
 Option Strict On
 Option Explicit On
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_DeepCalculator
 
 

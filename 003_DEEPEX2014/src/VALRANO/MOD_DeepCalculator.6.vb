@@ -1,17 +1,17 @@
-Imports VALRANO.MOD_Math
-Imports VALRANO.MOD_Supports
-Imports VALRANO.MOD_Walls
-Imports VALRANO.MOD_WallResults
-Imports VALRANO.MOD_StageClass
-Imports VALRANO.MOD_SoilCodes
-Imports VALRANO.MODwater
-Imports VALRANO.MOD_BoringClass
-Imports VALRANO.MOD_DesignSectionClass
-Imports VALRANO.MOD_XmlResults
-Imports VALRANO.MODprojectInfo
-Imports VALRANO.MOD_WallTemplate
-Imports VALRANO.MOD_3D_Project
-Namespace VALRANO
+Imports DEEPEX2014.MOD_Math
+Imports DEEPEX2014.MOD_Supports
+Imports DEEPEX2014.MOD_Walls
+Imports DEEPEX2014.MOD_WallResults
+Imports DEEPEX2014.MOD_StageClass
+Imports DEEPEX2014.MOD_SoilCodes
+Imports DEEPEX2014.MODwater
+Imports DEEPEX2014.MOD_BoringClass
+Imports DEEPEX2014.MOD_DesignSectionClass
+Imports DEEPEX2014.MOD_XmlResults
+Imports DEEPEX2014.MODprojectInfo
+Imports DEEPEX2014.MOD_WallTemplate
+Imports DEEPEX2014.MOD_3D_Project
+Namespace DEEPEX2014
 Partial Module MOD_DeepCalculator
 #Region "Anchored Walls"
     ' ********************************************************

@@ -1,5 +1,5 @@
 Imports System.Math
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_DeepCalculator
 
 

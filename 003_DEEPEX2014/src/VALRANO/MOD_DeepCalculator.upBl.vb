@@ -1,8 +1,8 @@
 Option Strict Off
 Imports System.Math
-Imports VALRANO.MOD_DeepCalculator
-Imports VALRANO.MOD_XmlResults
-Namespace VALRANO
+Imports DEEPEX2014.MOD_DeepCalculator
+Imports DEEPEX2014.MOD_XmlResults
+Namespace DEEPEX2014
 Partial Module MOD_DeepCalculator
 
     ''' <summary>

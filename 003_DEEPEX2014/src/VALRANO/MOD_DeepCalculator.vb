@@ -2,7 +2,7 @@ Imports System.Drawing.Drawing2D
 Imports System.Windows.Forms
 Imports MathNet.Numerics.LinearAlgebra.Factorization
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_DeepCalculator
 
 

@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_DeepCalculator
 
     Partial Public Class DeepCalculator

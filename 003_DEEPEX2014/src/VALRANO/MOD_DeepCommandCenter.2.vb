@@ -1,9 +1,9 @@
 Option Strict Off
 Imports Clipper2Lib
 Imports System.Diagnostics.Eventing.Reader
-Imports VALRANO.MOD_Hydro
+Imports DEEPEX2014.MOD_Hydro
 Imports Geometry
-Namespace VALRANO
+Namespace DEEPEX2014
 
 Partial Module MOD_DeepCommandCenter
 Partial Public Class DeepCommandCenters

@@ -1,6 +1,6 @@
 Imports RenveVoCloud
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Module MOD_DeepEXcloud
 
     Public DXremote As New DXremoteCheck

@@ -1,30 +1,16 @@
 Option Strict Off
-Imports VALRANO.MOD_StageClass
-Imports VALRANO.MOD_SoilCodes
-Imports VALRANO.MOD_Supports
-Imports VALRANO.MOD_3D_Project
-Imports VALRANO.MOD_XmlResults
+Imports DEEPEX2014.MOD_StageClass
+Imports DEEPEX2014.MOD_SoilCodes
+Imports DEEPEX2014.MOD_Supports
+Imports DEEPEX2014.MOD_3D_Project
+Imports DEEPEX2014.MOD_XmlResults
 Imports System.Xml.XPath
-Imports VALRANO.MODprojectInfo
+Imports DEEPEX2014.MODprojectInfo
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_DesignSectionClass
 
     Partial Public Class DesignSection
-        Public AngleFromY As Double
-        Public StageCur As Integer
-        Public RunFromLastStage As Boolean
-        Public femInteractorSYS As systematicInteractor
-        Public MeshDiscritization As Integer
-        Public FEMcombinealgorithms As Integer
-        Public AlgorithmicMethod As Integer
-        Public BoringIndex As Integer
-        Public IsCalculated As Boolean
-        Public WallElements As List(Of MOD_WallElements.WallElement)
-        Public UseCustomLineMode As Boolean
-        Public Mmax As Double
-        Public Rmax As Double
-        Public TunnelInstances As List(Of MOD_Tunnels.TunnelInstance)
 
         ''' <summary>
         ''' Runs one full analysis in its own folder under

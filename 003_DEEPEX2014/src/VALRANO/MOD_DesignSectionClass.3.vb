@@ -1,28 +1,22 @@
 #Region "Imports"
 
-Imports VALRANO.modProgressBar
+Imports DEEPEX2014.modProgressBar
 Imports System.IO
 Imports System.Windows.Forms
 Imports Networker
 Imports System.Net.Http
 Imports System.Text.Json
-Imports VALRANO.MOD_StageHolders
+Imports DEEPEX2014.MOD_StageHolders
 
 
 #End Region
 
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_DesignSectionClass
 
     Partial Public Class DesignSection
 
-        Public UseConventional As Boolean
-        Public UseSprings As Boolean
-        Public UseFE As Boolean
-        Public ControlESP As Boolean
-        Public LayerLines As List(Of ModBorings.SurfaceLine)
-        Public OptUseDistributionSurchargeApproachLEM As Integer
         Function Generate_WaterTableLevelTables() As String(,)
             Dim NW As Integer = GetNumberOfStages()
             Dim NF As Integer = GetNumberOfWalls()

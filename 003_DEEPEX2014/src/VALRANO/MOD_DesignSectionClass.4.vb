@@ -1,44 +1,41 @@
 Option Strict Off
 Option Explicit On
 
-Imports VALRANO.MOD_Alignment_3D
-Imports VALRANO.MOD_Supports_Collections
-Imports VALRANO.MOD_WallTypes
-Imports VALRANO.ModTrainLoads
-Imports VALRANO.MOD_StageClass
-Imports VALRANO.MOD_StageHolderClass
-Imports VALRANO.MOD_SupportLoadClass
-Imports VALRANO.MOD_Tunnels
-Imports VALRANO.MOD_Declarations
-Imports VALRANO.MOD_WallTypeClass
-Imports VALRANO.MOD_SoilCodes
-Imports VALRANO.MOD_StageHoldersGeneric
-Imports VALRANO.MOD_CoreDefinitions
-Imports VALRANO.MOD_Coordinates
-Imports VALRANO.MOD_Loads_Collections
-Imports VALRANO.MOD_CoreOperations
+Imports DEEPEX2014.MOD_Alignment_3D
+Imports DEEPEX2014.MOD_Supports_Collections
+Imports DEEPEX2014.MOD_WallTypes
+Imports DEEPEX2014.ModTrainLoads
+Imports DEEPEX2014.MOD_StageClass
+Imports DEEPEX2014.MOD_StageHolderClass
+Imports DEEPEX2014.MOD_SupportLoadClass
+Imports DEEPEX2014.MOD_Tunnels
+Imports DEEPEX2014.MOD_Declarations
+Imports DEEPEX2014.MOD_WallTypeClass
+Imports DEEPEX2014.MOD_SoilCodes
+Imports DEEPEX2014.MOD_StageHoldersGeneric
+Imports DEEPEX2014.MOD_CoreDefinitions
+Imports DEEPEX2014.MOD_Coordinates
+Imports DEEPEX2014.MOD_Loads_Collections
+Imports DEEPEX2014.MOD_CoreOperations
 
-Imports VALRANO.MOD_Walls
-Imports VALRANO.MOD_DataAndTypes
+Imports DEEPEX2014.MOD_Walls
+Imports DEEPEX2014.MOD_DataAndTypes
 
-Imports VALRANO.MOD_Supports
-Imports VALRANO.MOD_TrainLoads
-Imports VALRANO.MOD_Tiebacks
-Imports VALRANO.MOD_Tunnels_Collections
-Imports VALRANO.MOD_3D_Project
+Imports DEEPEX2014.MOD_Supports
+Imports DEEPEX2014.MOD_TrainLoads
+Imports DEEPEX2014.MOD_Tiebacks
+Imports DEEPEX2014.MOD_Tunnels_Collections
+Imports DEEPEX2014.MOD_3D_Project
 Imports Newtonsoft.Json
-Imports VALRANO.MOD_Constants
-Imports VALRANO.MOD_SoilImprovementClass
-Imports VALRANO.MOD_SlopeStabl
-Namespace VALRANO
+Imports DEEPEX2014.MOD_Constants
+Imports DEEPEX2014.MOD_SoilImprovementClass
+Imports DEEPEX2014.MOD_SlopeStabl
+Namespace DEEPEX2014
 
 Partial Module MOD_DesignSectionClass
 
 
     Partial Public Class DesignSection
-        Public ShapeType As Integer
-        Public Trains As List(Of MOD_TrainLoads.TrainTrackLoad)
-        Public SoilNails As List(Of MOD_SlopeStabl.SoilNail)
 
         ''' <summary>
         ''' Collects the section summary into nested dictionaries and lists, then serializes it once

@@ -1,52 +1,24 @@
-Imports VALRANO.MOD_Redesign
-Imports VALRANO.MOD_DesignSections
-Namespace VALRANO
+Imports DEEPEX2014.MOD_Redesign
+Imports DEEPEX2014.MOD_DesignSections
+Namespace DEEPEX2014
 Partial Module MOD_DesignSectionClass
     ''' <summary>
     ''' Represents a design section for automatic design routines
     ''' </summary>
     ''' <remarks></remarks>
     Partial Public Class DesignSection
-        Public TagManager As DesignSectionTagManager
-        Public Name As String 'name of section
-        Public Nstages As Integer
-        Public ProjectInfo As ProjectInformation
-        Public MyInfo As ProjectInformation
         ''' <summary>
         ''' Basic coordinate settings for the section
         ''' </summary>
-        Public GlobalXY As GraphSetting
 
 
         ''' <summary>
         ''' Staging for left and right wall
         ''' </summary>
-        Public Staging As List(Of StageHolder)
-        Public UseRightWall As Boolean
 
-        Public PrescribedLoads As List(Of PrescribedLoad)
-        Public SlopeSR() As SlopeSearch
         
-        Public Supports As List(Of Support), DEEP_RED As DEEP_Redesign 'a Deep Redesign Instance
-        Public MySteelCode As Integer
-        Public MySupportSteelCodeALL As Integer
-        Public MySupportSteelCodeULT As Integer
 
-        Public SteelCodeIndex As Integer
-        Public ConcCodeIndex As Integer
-        Public STAT_nITER As Integer
-        Public STAT_Confidence As Double
-        Public STAT_Use As Boolean
-        Public STAT_AutoSTRconfidence As Boolean
-        Public Soil_Changes As List(Of SOIL_CHANGE)
-        Public LinkToDesignSection As Boolean
-        Public LinkIndex As Integer
-        Public UseLoadCombination As Boolean
-        Public LoadCombinationIndex As Integer
-        Public Crack_AllowWidth_ShortTerm As Double, Crack_AllowWidth_LongTerm As Double
 
-        Public Const SurchargeMethod_Wedge_SoilThrustFirst As Integer = 10
-        Public ConsequenceIndex As Integer
 
         Public Sub CreateNewDesignSection(ByRef MyU As Integer, ByRef WallSections() As Wall, ByRef P3 As Project3D_Deep)
             'in this new version(deepex 11 bit) we create a general "UserGet" section which holds the values 

@@ -1,11 +1,11 @@
 Imports TriangleNet.Data
-Imports VALRANO.ModMain
-Imports VALRANO.MOD_3D_Project
-Imports VALRANO.MOD_DesignSectionClass
-Imports VALRANO.MOD_MATERIALS
-Imports VALRANO.MOD_BoringClass
-Imports VALRANO.MOD_Surcharges
-Namespace VALRANO
+Imports DEEPEX2014.ModMain
+Imports DEEPEX2014.MOD_3D_Project
+Imports DEEPEX2014.MOD_DesignSectionClass
+Imports DEEPEX2014.MOD_MATERIALS
+Imports DEEPEX2014.MOD_BoringClass
+Imports DEEPEX2014.MOD_Surcharges
+Namespace DEEPEX2014
 Partial Module MOD_DesignSections
     ''' <summary>
     ''' Rebuilds wall sections and the gravity-wall list from the design sections, then pulls

@@ -1,8 +1,8 @@
 Option Strict Off
 
-Imports VALRANO.MOD_DesignSectionClass
+Imports DEEPEX2014.MOD_DesignSectionClass
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_DesignSections
 
     Public Sub Delete_RT_WallSection(ByRef WL As List(Of MOD_RT_WALL.RT_Wall), ByRef DS() As DesignSection, ByVal nDEL As Integer, ByRef P3 As Project3D_Deep)

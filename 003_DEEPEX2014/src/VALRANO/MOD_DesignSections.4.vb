@@ -1,20 +1,20 @@
-Imports VALRANO.MOD_BoringClass
-Imports VALRANO.MOD_Buildings
-Imports VALRANO.MOD_DesignSectionClass
-Imports VALRANO.MOD_Footings
-Imports VALRANO.MODgraphs
-Imports VALRANO.MODsoils
-Imports VALRANO.MOD_SlurryTrench
-Imports VALRANO.MOD_StageClass
-Imports VALRANO.MOD_WallResults
-Namespace VALRANO
+Imports DEEPEX2014.MOD_BoringClass
+Imports DEEPEX2014.MOD_Buildings
+Imports DEEPEX2014.MOD_DesignSectionClass
+Imports DEEPEX2014.MOD_Footings
+Imports DEEPEX2014.MODgraphs
+Imports DEEPEX2014.MODsoils
+Imports DEEPEX2014.MOD_SlurryTrench
+Imports DEEPEX2014.MOD_StageClass
+Imports DEEPEX2014.MOD_WallResults
+Namespace DEEPEX2014
 Partial Module MOD_DesignSections
 
     ''' <summary>
     ''' Fills RATACT_3D2D with per-elevation 3D/2D ratios for this stage. The flag is cleared first,
     ''' so every early exit, circular shape or non-3D stage leaves the ratios marked not calculated.
     ''' </summary>
-    Public Sub Set3D_AnalysisRatios(ByRef MyN As Integer, ByRef MyST As VALRANO.MOD_StageClass.Stage, ByRef MyW As VALRANO.MOD_WallResults.WallResults, ByRef DS As VALRANO.MOD_DesignSectionClass.DesignSection, ByRef MySoils As System.Collections.Generic.List(Of Soil), ByRef tempACT3D As MOD_SlopeActivePassive.ActivePassivePressureCalculator, ByRef DR_Side As Integer, ByRef OptShowFRMB As Boolean, ByRef MyB As VALRANO.MOD_BoringClass.Boring, ByRef RATACT_3D2D As MOD_SlopeActivePassive.Ratios2D3Darching, ByRef MyFRM As VALRANO.FormMainNew, ByRef TXT_Up As Object, ByRef DS_Index As Integer, ByRef Windex As Integer, ByRef MyScratch As MOD_ScratchWriter.ScratchWriter, ByRef OptRecordScratch As Boolean, ByRef P3 As MOD_3D_Project.Project3D_Deep)
+    Public Sub Set3D_AnalysisRatios(ByRef MyN As Integer, ByRef MyST As DEEPEX2014.MOD_StageClass.Stage, ByRef MyW As DEEPEX2014.MOD_WallResults.WallResults, ByRef DS As DEEPEX2014.MOD_DesignSectionClass.DesignSection, ByRef MySoils As System.Collections.Generic.List(Of Soil), ByRef tempACT3D As MOD_SlopeActivePassive.ActivePassivePressureCalculator, ByRef DR_Side As Integer, ByRef OptShowFRMB As Boolean, ByRef MyB As DEEPEX2014.MOD_BoringClass.Boring, ByRef RATACT_3D2D As MOD_SlopeActivePassive.Ratios2D3Darching, ByRef MyFRM As DEEPEX2014.FormMainNew, ByRef TXT_Up As Object, ByRef DS_Index As Integer, ByRef Windex As Integer, ByRef MyScratch As MOD_ScratchWriter.ScratchWriter, ByRef OptRecordScratch As Boolean, ByRef P3 As MOD_3D_Project.Project3D_Deep)
         'this determines a priori what the 2D_3D ratios should be (if based on expected 2D failure)
         'LAST STEP compute active pressures on wall to determine array of 2D ratios
         RATACT_3D2D.IsCalculated = False

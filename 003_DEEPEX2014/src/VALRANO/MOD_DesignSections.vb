@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_DesignSections
     ''' <summary>
     ''' Writes the whole project to the open file nFILE, one block after another in a fixed order.

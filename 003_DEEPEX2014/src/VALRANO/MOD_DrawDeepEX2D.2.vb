@@ -5,12 +5,12 @@ Imports MathNet.Numerics.Differentiation
 Imports System.Math
 Imports MathNet.Numerics.Statistics.StatisticExtensions
 Imports MathNet.Numerics.IntegralTransforms
-Imports VALRANO.MOD_PropertyGridColloction
+Imports DEEPEX2014.MOD_PropertyGridColloction
 Imports MathNet.Numerics.Statistics
 Imports MathNet.Numerics.Optimization.TrustRegion
 Imports MathNet.Numerics.Providers.LinearAlgebra.Mkl
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_DrawDeepEX2D
 
     Partial Public Class DrawDeepEX2D
@@ -19,7 +19,6 @@ Partial Module MOD_DrawDeepEX2D
         ''' This is an extra factor on the axial scale for type 7 FEM results. As a Shared Double it
         ''' stays 0 until something assigns it.
         ''' </summary>
-        Public Shared ScaleFEMdraw As Double
 
 
         ''' <summary>

@@ -1,6 +1,6 @@
 Option Strict Off
 
-Namespace VALRANO
+Namespace DEEPEX2014
     Partial Module MOD_DrawDeepEX2D
 
         Partial Class DrawDeepEX2D

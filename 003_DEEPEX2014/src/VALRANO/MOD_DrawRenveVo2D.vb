@@ -1,6 +1,6 @@
 Imports System.Drawing.Drawing2D
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_DrawRenveVo2D
 
     Partial Public Class DrawRenveVo2D

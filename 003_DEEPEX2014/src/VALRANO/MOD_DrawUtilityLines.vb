@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Module MOD_DrawUtilityLines
     ''' <summary>
     ''' The level is rounded by CInt and used as alpha. Color.FromArgb throws for values outside

@@ -1,6 +1,6 @@
-Imports VALRANO.MODgraphs
+Imports DEEPEX2014.MODgraphs
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_DrawWallResults
     Partial Public Class DrawWallResults
 

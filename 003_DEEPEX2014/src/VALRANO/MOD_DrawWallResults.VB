@@ -1,19 +1,17 @@
-Imports VALRANO.MOD_DrawDeepEX2D
-Imports VALRANO.MOD_StrControl
-Imports VALRANO.MOD_WallResults
-Imports VALRANO.MODgraphs
-Imports VALRANO.MODprojectInfo
+Imports DEEPEX2014.MOD_DrawDeepEX2D
+Imports DEEPEX2014.MOD_StrControl
+Imports DEEPEX2014.MOD_WallResults
+Imports DEEPEX2014.MODgraphs
+Imports DEEPEX2014.MODprojectInfo
 Imports MathNet.Numerics.RootFinding
-Imports VALRANO.MOD_DrawWallResults
-Imports VALRANO.MOD_Results
+Imports DEEPEX2014.MOD_DrawWallResults
+Imports DEEPEX2014.MOD_Results
 
 
-Namespace VALRANO
+Namespace DEEPEX2014
     Partial Module MOD_DrawWallResults
         Partial Public Class DrawWallResults
 
-            Public Const ResultsSeismicPressures As Integer = 23
-            Public Const ResultsLateralStressesTotal As Integer = 40
 
             Public Shared Sub Draw_SurchargeStresses(ByRef g As Graphics, ByVal MyN As Integer, ByRef MyWW As WallResults, ByRef MyG As GraphSetting,
                                                    ByVal SCLDraw As Double, ByVal Xo As Double, ByVal Yo As Double, ByRef MyGS As GraphSetting, ByRef MyFont As Font, ByRef MyI As ProjectInformation)

@@ -1,7 +1,7 @@
 Imports Draw = System.Drawing
 Imports TriangleNet.Geometry
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_Footings
     Partial Public Class Footing
 

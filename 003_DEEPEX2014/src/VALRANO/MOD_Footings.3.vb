@@ -1,8 +1,8 @@
-Imports VALRANO.ModBorings
-Imports VALRANO.MOD_SlabStrip
-Imports VALRANO.MOD_LoadGroup
+Imports DEEPEX2014.ModBorings
+Imports DEEPEX2014.MOD_SlabStrip
+Imports DEEPEX2014.MOD_LoadGroup
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_Footings
 
 

@@ -1,16 +1,12 @@
 Option Strict Off
 Option Explicit On
 Imports System.Math
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_Footings
 
 
     Partial Public Class Footing
-        Public Name As String
         Public TAG As String
-        Public x As Double
-        Public z() As Double
-        Public y As Double
         Public MaterialType As Integer = MAT_CONC
         Public Const MAT_CONC As Integer = 0
         Public Const MAT_STEEL As Integer = 1
@@ -19,16 +15,7 @@ Partial Module MOD_Footings
         Public yg As Double 'GEOMETRY
         Public ConcMatIndex As Integer
         Public RebarMatIndex As Integer
-        Public T As Double
-        Public L As Double 'INTO EMBEDMENT
-        Public Bx As Double
-        Public By As Double 'Load dispersion
-        Public r As Double
         Public chamfer As Double
-        Public Dx As Double
-        Public Dy As Double 'Depth of footing z2-z1
-        Public nMin As Double
-        Public Dyw As Double  '' Water Above z1
 
         Public Const Shape_Rect As Integer = 0
         Public Const Shape_CIRC As Integer = 1
@@ -36,38 +23,20 @@ Partial Module MOD_Footings
         Public Const Shape_HEX As Integer = 3
         Public Const Shape_OCT As Integer = 4
         Public Const Shape_USER As Integer = 5
-        Public Shape As Integer
 
         ''' <summary>
         ''' The stage arrays (IsActive, z, P and the others) are indexed by stage number MyN.
         ''' Footings_RecheckStages keeps their size in step with the design sections.
         ''' </summary>
-        Public IsActive() As Boolean
-        Public IsSurface As Boolean ' Does not have depth
-        Public TreatAsPointLoad() As Boolean 'instead of integrating over A
-        Public AverageLoad() As Boolean
-        Public P() As Double ' Nfm
-        Public Vx() As Double ' Nfm
-        Public Vy() As Double ' Nfm
-        Public Mx() As Double ' Nfm
-        Public Myy() As Double ' Nfm
-        Public Torsion() As Double ' Nfm
-
-        Public THETA As Double  ''Rotation
 
 
-        Public WallIndex As Integer
-        Public ElasticityEquation As Integer
 
 
-        Public DetectPath As MOD_NewDrawingFunctions.DetectionPath
-        Public DetectPathPlan As MOD_NewDrawingFunctions.DetectionPath
+
 
         Public Piles As List(Of FootingPile) = New List(Of FootingPile)
         Public RES As MOD_PileCapResults.PileCapResults = New MOD_PileCapResults.PileCapResults
-        Public PilesAreFixed As Boolean
 
-        Public PileCapLatLoadSharePercent As Double
 
         Public LoadingMode As Integer = LoadingModeType_OneLoad
         Public MyLoads As New List(Of LoadGroup)

@@ -1,9 +1,9 @@
-Imports VALRANO.MOD_InclinoViewer
+Imports DEEPEX2014.MOD_InclinoViewer
 Imports ZedGraph
 Imports System.Xml
 
-Namespace VALRANO
-Module MOD_Graph
+Namespace DEEPEX2014
+Public Module MOD_Graph
 
 
     ''' <summary>

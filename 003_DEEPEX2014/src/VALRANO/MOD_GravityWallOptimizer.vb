@@ -1,8 +1,8 @@
-Imports VALRANO.MOD_DEEPCalculator
-Imports VALRANO.MOD_StabilityBlock
-Imports VALRANO.MOD_StabilityNBS
+Imports DEEPEX2014.MOD_DEEPCalculator
+Imports DEEPEX2014.MOD_StabilityBlock
+Imports DEEPEX2014.MOD_StabilityNBS
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Module MOD_GravityWallOptimizer
     Public Class BlockGravityWallOptimizer
 

@@ -1,11 +1,11 @@
 Imports System.Collections.Generic
 Imports System.Drawing.Drawing2D
 Imports System.Xml
-Imports VALRANO.MODmain
-Imports VALRANO.MODprojectInfo
-Imports VALRANO.MODsoils
+Imports DEEPEX2014.MODmain
+Imports DEEPEX2014.MODprojectInfo
+Imports DEEPEX2014.MODsoils
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_Helical
 
     ''' <summary>
@@ -265,29 +265,9 @@ Partial Module MOD_Helical
 
     Partial Public Class HelicPlateResults
 
-        Public Z, X, Y As Double
-        Public D As Double, T As Double, Pitch As Double
-        Public Ah As Double ' Effective area
         Public IsRectangular As Boolean
-        Public H As Double ' height in case of rectangular plate
-        Public CAPGEO() As Double
-        Public CAPGEOULT() As Double
-        Public CAPGEO_TENS() As Double
-        Public CAPGEOULT_TENS() As Double
-        Public CAPSTR() As Double
-        Public V_SVE() As Double
         'Dimension strength parameters
-        Public c() As Double
-        Public nQ() As Double
-        Public PHI() As Double
-        Public MySL As Soil()
-        Public Esoil() As Double
-        Public Gsoil() As Double
-        Public MyNSPT() As Double
-        Public MyNSPT_TENS() As Double
         Public MyXML As MyXML_Result()
-        Public MyPY As MOD_HelicalPileResults.PYresponse()
-        Public MyPYtension As MOD_HelicalPileResults.PYresponse()
 
 
         ''' <summary>

@@ -1,7 +1,7 @@
 Imports System.Xml
 
-Namespace VALRANO
-Module MOD_HelicalPileAnalysisSettings
+Namespace DEEPEX2014
+Public Module MOD_HelicalPileAnalysisSettings
 
     Public Class Helical_Analysis_Settings
 

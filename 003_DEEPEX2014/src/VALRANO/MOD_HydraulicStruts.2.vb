@@ -1,63 +1,32 @@
-Namespace VALRANO
+Namespace DEEPEX2014
     Partial Module MOD_HydraulicStruts
         Partial Public Class HydraulicStrut
-            Public TAG As String
-            Public Manufacturer As String
 
             'strut sections
-            Public StartPlate As StrutPlateStiffenerConnection  'the start end plate will always be assumed to be non-yielding
-            Public EndPlate As StrutPlateStiffenerConnection  'the end plate will always be assumed to be non-yielding
-            Public StartStrutPlate As StrutPlateStiffenerConnection
-            Public EndStrutPlate As StrutPlateStiffenerConnection
-            Public StartConnector As StrutConnection
-            Public EndConnector As StrutConnection
             '----------------------
             'jack properties
             '----------------------
-            Public UseJack As Boolean
             ''' <summary>
             ''' Any value other than 1 is treated as hydraulic and uses Efluid.
             ''' </summary>
-            Public JackType As Integer   '1- Solid Shaft, 2-Hydraulic
-            Public Lhydraulics As Double   'Length of the hydraulic element
             ''' <summary>
             ''' Multiplied by NumberOfHydraulicUnits (at least 1) to get the jack area.
             ''' </summary>
-            Public Ahydraulics As Double    'area of one hydraulic cilinder
-            Public Efluid As Double
-            Public Dhydraulic As Double
-            Public DhydInner As Double
-            Public LHydraulicUnit As Double 'length of the jack
-            Public HYD_Lmax As Double
-            Public HYD_Lmin As Double
-            Public HYD_Lout As Double  'length of outside pipe
-            Public NumberOfHydraulicUnits As Integer    'number of hydraulic elements
-            Public Lconnect As Double    'space between hydraulics (usually zero for no other special element)
             '----------------------
             'other properties
             '----------------------
-            Public STDL As List(Of Double)   'mandatory standard lengths
             '----------------------
             '2023-10 update - two sides for struts that can be STE or stepped opposite directions
             '----------------------
-            Public TransitionsAreSymmetrical As Boolean
-            Public LeftTransitions As List(Of StrutTransition)
-            Public RightTransitions As List(Of StrutTransition)
             '----------------------
             'new stuff - various
             '----------------------
-            Public HasRatedStrength As Boolean
-            Public Pall As Double    'allowable 
-            Public Pyield As Double 'capacity (limit)
-            Public FySteel As Double
             ''' <summary>
             ''' Each profile is a capacity-against-length curve, read at the strut's total length.
             ''' </summary>
-            Public CapProfiles As List(Of StrutCapacityEnvelopeProfile)  'yield and allowable profiles
             '------------------------------------------------------------------------------
             '               M E M B E R    G E N E R A L     M E T H O D S 
             '------------------------------------------------------------------------------
-            Public Shared NextItemTagCounter As Integer
             Public Sub CheckAgainstRatedStrengths(ByRef MyBM As Beam_Check, ByVal IsAllowable As Boolean, ByRef Ltotal As Double, ByRef OptCheckSTR As Boolean, ByRef MyL As BeamLoad)
                 ' Captured before any rated-strength or profile step overwrites them. All later
                 ' ratios rescale from these incoming values, so this must stay first.

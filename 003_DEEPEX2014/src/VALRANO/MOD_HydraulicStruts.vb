@@ -2,13 +2,13 @@ Option Strict Off
 Option Explicit On
 
 Imports System.Math
-Imports VALRANO.MOD_Some_Structural_Elements
-Imports VALRANO.MOD_RenveVo_IO
-Imports VALRANO.MODprojectInfo
+Imports DEEPEX2014.MOD_Some_Structural_Elements
+Imports DEEPEX2014.MOD_RenveVo_IO
+Imports DEEPEX2014.MODprojectInfo
 Imports System.Drawing
 Imports System.Drawing.Drawing2D
 Imports Clipper2Lib
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_HydraulicStruts
 
 #Region "HydraulicStruts"
@@ -16,8 +16,6 @@ Partial Module MOD_HydraulicStruts
 
     Partial Public Class HydraulicStrut
 
-        Public Name As String
-        Public MainStrutSection As MOD_Struts.Strut
 
 
         ''' <summary>

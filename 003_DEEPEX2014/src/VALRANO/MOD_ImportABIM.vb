@@ -1,6 +1,6 @@
 Imports System.Text
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Module MOD_ImportABIM
     Public EnableABIMimport As Boolean = False
     Public GenerateAMIBoutput As Boolean

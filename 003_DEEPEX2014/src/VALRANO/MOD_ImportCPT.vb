@@ -1,15 +1,15 @@
 Option Explicit On
 Imports Microsoft.VisualBasic.FileIO
 Imports System.Math
-Imports VALRANO.ModMain
-Imports VALRANO.MODsoils
-Imports VALRANO.MODmaterials
-Imports VALRANO.MODgraphs
-Imports VALRANO.MODprojectInfo
-Imports VALRANO.MOD_ErrorHandler
-Imports VALRANO.MOD_SoilLayers
+Imports DEEPEX2014.ModMain
+Imports DEEPEX2014.MODsoils
+Imports DEEPEX2014.MODmaterials
+Imports DEEPEX2014.MODgraphs
+Imports DEEPEX2014.MODprojectInfo
+Imports DEEPEX2014.MOD_ErrorHandler
+Imports DEEPEX2014.MOD_SoilLayers
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_ImportCPT
 
     Partial Public Class ImportCPT
@@ -286,14 +286,8 @@ Partial Module MOD_ImportCPT
 
     Partial Public Class CPTlog
 
-        Public Name As String
-        Public Number_of_Samples As Integer
-        Public Test_Depth As Double
-        Public WaterDepth As Double
-        Public Units As String
         Public nKT As Double = 14
         Public alpha As Double = 0.775
-        Public Samples() As CPTlogPoint
         Private Const Unit_Length_Meter As Integer = 0
         Private Const Unit_Length_Feet As Integer = 1
         Private Const Unit_Stress_kPa As Integer = 0
@@ -303,12 +297,7 @@ Partial Module MOD_ImportCPT
         Private Const Unit_Stress_MPa As Integer = 4
         Private Const Unit_Stress_WATER_FT As Integer = 5
         Private Const Unit_Stress_WATER_m As Integer = 6
-        Public Maxqt As Double
-        Public Maxfs As Double
-        Public MaxU As Double
-        Public MinU As Double
 
-        Public x As Double
         Public y As Double
         Public z As Double
         Public HasGlobalCoordinates As Boolean

@@ -3,33 +3,22 @@ Option Explicit On
 Imports GMap.NET
 Imports GMap.NET.WindowsForms
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Module MOD_InclinoViewer
 
     Partial Public Class Inclino
-        Public Name As String
-        Public Readings() As Reading
         ''' <summary>
         ''' Orientation in degrees; the A axis lies at 90° minus alpha from plan X and the B axis at
         ''' -alpha.
         ''' </summary>
-        Public alpha As Double
         ''' <summary>
         ''' LAT and LON place the probe in map mode; X_Point and Y_Point place it on the site plan.
         ''' </summary>
-        Public LAT As Double
-        Public LON As Double
-        Public X_Point As Double
-        Public Y_Point As Double
-        Public MyColor As Color
-        Public MyZones() As MaxMin_Zone
 
-        Public DetectPath As DetectionPath
 
         ''' <summary>
         ''' Selects GenerateDeltasDifferentElevations over GenerateDeltas for every reading.
         ''' </summary>
-        Public UseDifferentElevations As Boolean
         Public Sub GenerateTimeGraphs()
             'generate delta vs. time graphs for each zone filled with columns
             If MyZones Is Nothing Then Exit Sub

@@ -2,7 +2,7 @@ Imports GMap.NET
 Imports System.Globalization
 Imports System.Text
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_InclinoViewer
 
     Partial Public Class Inclino

@@ -1,10 +1,10 @@
-Imports VALRANO.MODgraphs
-Imports VALRANO.MOD_RC_Slab
+Imports DEEPEX2014.MODgraphs
+Imports DEEPEX2014.MOD_RC_Slab
 Imports System.Xml
-Imports ValraNo
+Imports DEEPEX2014
 
-Namespace VALRANO
-Module MOD_InclinometerMomentConnector
+Namespace DEEPEX2014
+Public Module MOD_InclinometerMomentConnector
     ''' <summary>
     ''' Draw_Displacement reads CustomType and MyFillBrush from this, so it must hold a settings
     ''' object before any displacement is drawn.
@@ -65,7 +65,7 @@ Module MOD_InclinometerMomentConnector
         Public Const Equation_Squarte As Integer = 1
         Public FittingPoints As Integer = 5
 
-        Public Shared Function CloneList(ByRef L As List(Of VALRANO.MOD_InclinometerMomentConnector.InclinometerMomentResult)) As List(Of InclinometerMomentResult)
+        Public Shared Function CloneList(ByRef L As List(Of DEEPEX2014.MOD_InclinometerMomentConnector.InclinometerMomentResult)) As List(Of InclinometerMomentResult)
             Dim NewL As New List(Of InclinometerMomentResult)
             If L Is Nothing Then Return NewL
             For Each C In L
@@ -372,7 +372,7 @@ Module MOD_InclinometerMomentConnector
             Next
         End Sub
 
-        Public Shared Sub Draw_Moments(ByRef g As Drawing.Graphics, ByRef MyG As VALRANO.MODgraphs.GraphSetting, ByVal SCLDraw As Double, ByVal Xo As Double, ByVal Yo As Double,
+        Public Shared Sub Draw_Moments(ByRef g As Drawing.Graphics, ByRef MyG As DEEPEX2014.MODgraphs.GraphSetting, ByVal SCLDraw As Double, ByVal Xo As Double, ByVal Yo As Double,
                  ByRef MyFont As System.Drawing.Font, ByRef MyI As MODprojectInfo.ProjectInformation, ByRef L As List(Of InclinometerMomentResult), ByRef GraphWidth As Integer)
             If L Is Nothing Then Exit Sub
             If L.Count = 0 Then Exit Sub
@@ -461,7 +461,7 @@ Module MOD_InclinometerMomentConnector
                                      MOD_DrawDeepEX2D.DrawResultsSettings(9).MyFillBrush,
                                      False, MyGS, Nx, Nothing, Nothing, MyFont)
         End Sub
-        Public Shared Sub Draw_Displacements(ByRef g As Drawing.Graphics, ByRef MyG As VALRANO.MODgraphs.GraphSetting, ByVal SCLDraw As Double, ByVal Xo As Double, ByVal Yo As Double,
+        Public Shared Sub Draw_Displacements(ByRef g As Drawing.Graphics, ByRef MyG As DEEPEX2014.MODgraphs.GraphSetting, ByVal SCLDraw As Double, ByVal Xo As Double, ByVal Yo As Double,
                  ByRef MyFont As System.Drawing.Font, ByRef MyI As MODprojectInfo.ProjectInformation, ByRef L As List(Of InclinometerMomentResult), ByRef GraphWidth As Integer)
             If L Is Nothing Then Exit Sub
             If L.Count = 0 Then Exit Sub
@@ -572,7 +572,7 @@ Module MOD_InclinometerMomentConnector
                                      InclDeflectionGraphSetting.MyFillBrush,
                                      False, MyGS, Nx, Nothing, Nothing, MyFont)
         End Sub
-        Public Shared Sub Draw_DisplacementsFitted(ByRef g As Drawing.Graphics, ByRef MyG As VALRANO.MODgraphs.GraphSetting, ByVal SCLDraw As Double, ByVal Xo As Double, ByVal Yo As Double,
+        Public Shared Sub Draw_DisplacementsFitted(ByRef g As Drawing.Graphics, ByRef MyG As DEEPEX2014.MODgraphs.GraphSetting, ByVal SCLDraw As Double, ByVal Xo As Double, ByVal Yo As Double,
                  ByRef MyFont As System.Drawing.Font, ByRef MyI As MODprojectInfo.ProjectInformation, ByRef L As List(Of InclinometerMomentResult), ByRef GraphWidth As Integer, OptShowInInchOrMM As Boolean)
             If L Is Nothing Then Exit Sub
             If L.Count = 0 Then Exit Sub
@@ -679,7 +679,7 @@ Module MOD_InclinometerMomentConnector
                                      False, MyGS, Nx, Nothing, Nothing, MyFont)
         End Sub
 
-        Public Shared Sub Draw_DisplacementsPredicted(ByRef g As Drawing.Graphics, ByRef MyG As VALRANO.MODgraphs.GraphSetting, ByVal SCLDraw As Double, ByVal Xo As Double, ByVal Yo As Double,
+        Public Shared Sub Draw_DisplacementsPredicted(ByRef g As Drawing.Graphics, ByRef MyG As DEEPEX2014.MODgraphs.GraphSetting, ByVal SCLDraw As Double, ByVal Xo As Double, ByVal Yo As Double,
                  ByRef MyFont As System.Drawing.Font, ByRef MyI As MODprojectInfo.ProjectInformation, ByRef L As List(Of InclinometerMomentResult), ByRef GraphWidth As Integer, OptShowInInchOrMM As Boolean)
             If L Is Nothing Then Exit Sub
             If L.Count = 0 Then Exit Sub

@@ -1,11 +1,11 @@
 Imports System.Xml
-Imports VALRANO.MOD_LoadTypes
-Imports VALRANO.MOD_SoilCodes
-Imports VALRANO.MOD_3D_Project
-Imports VALRANO.MOD_StripSurcharges
-Imports VALRANO.MOD_UI
+Imports DEEPEX2014.MOD_LoadTypes
+Imports DEEPEX2014.MOD_SoilCodes
+Imports DEEPEX2014.MOD_3D_Project
+Imports DEEPEX2014.MOD_StripSurcharges
+Imports DEEPEX2014.MOD_UI
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Module MOD_LoadCombinations
     ''' <summary>
     ''' Module-wide set that every LoadFactor_* function reads through DS.LoadCombinationIndex. The

@@ -1,6 +1,6 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 
-Module MOD_MSE
+Public Module MOD_MSE
 
     Public Class MSEstageOptions
         Public IsActive As Boolean

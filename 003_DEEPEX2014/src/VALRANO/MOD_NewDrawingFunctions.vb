@@ -1,15 +1,8 @@
 Imports System.Drawing.Drawing2D
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_NewDrawingFunctions
     Partial Public Class DetectionPath
-        Public ActualX As Double
-        Public ActualY As Double
-        Public X() As Integer
-        Public Y() As Integer
-        Public Type As Integer
-        Public GRP As GraphicsPath
-        Public PTS() As Drawing.Point
 
         ''' <summary>
         ''' Builds the closed side-view outline of the pile into PTS and GRP, in screen pixels. GRP

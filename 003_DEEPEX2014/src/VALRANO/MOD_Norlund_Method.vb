@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Module MOD_Norlund_Method
     ''' <summary>
     ''' Computes empirical capacity factors for driven piles. Each factor is read from a family of

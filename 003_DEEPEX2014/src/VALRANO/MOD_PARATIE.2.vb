@@ -1,8 +1,8 @@
-Imports VALRANO.MOD_StageClass
-Imports VALRANO.MOD_HINGES
-Imports VALRANO.MOD_WallResults
+Imports DEEPEX2014.MOD_StageClass
+Imports DEEPEX2014.MOD_HINGES
+Imports DEEPEX2014.MOD_WallResults
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_PARATIE
     ''' <summary>
     ''' Computes passive (MyKP) and active (MyKA) coefficients for one friction angle in degrees,

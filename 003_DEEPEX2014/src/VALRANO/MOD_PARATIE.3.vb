@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_PARATIE
     ''' <summary>
     ''' Builds the complete analysis script for one design section and returns it as one string. It

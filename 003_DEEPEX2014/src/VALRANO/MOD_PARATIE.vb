@@ -3,7 +3,7 @@ Imports Clipper2Lib
 Imports RenveVo
 Imports MathNet.Numerics
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_PARATIE
 
     ''' <summary>

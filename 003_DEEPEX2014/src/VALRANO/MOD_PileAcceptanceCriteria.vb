@@ -1,6 +1,6 @@
-Imports VALRANO.ModMain
-Namespace VALRANO
-Module MOD_PileAcceptanceCriteria
+Imports DEEPEX2014.ModMain
+Namespace DEEPEX2014
+Public Module MOD_PileAcceptanceCriteria
 
     Public Class PileSettlementAcceptance
         Public Name As String = "Elastic"
@@ -264,7 +264,7 @@ Module MOD_PileAcceptanceCriteria
         ''' </summary>
         Public Sub copy(ByRef P2 As PileSettlementAcceptance)
             If P2 Is Nothing Then
-                P2 = New VALRANO.PileSettlementAcceptance
+                P2 = New DEEPEX2014.PileSettlementAcceptance
             End If
             P2.Name = Name
             P2.a = a

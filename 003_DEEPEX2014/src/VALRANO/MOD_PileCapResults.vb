@@ -1,41 +1,6 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_PileCapResults
     Partial Class PileCapMeshResults
-        Public Dxmax As Double
-        Public Dxmin As Double
-        Public Dymax As Double
-        Public Dymin As Double
-        Public Dzmax As Double
-        Public Dzmin As Double
-        Public Recmax As Double
-        Public Recmin As Double
-        Public Rxmax As Double
-        Public Rxmin As Double
-        Public Rymax As Double
-        Public Rymin As Double
-        Public Rzmax As Double
-        Public Rzmin As Double
-        Public m11max As Double
-        Public m11min As Double
-        Public m22max As Double
-        Public m22min As Double
-        Public q1max As Double
-        Public q1min As Double
-        Public q2max As Double
-        Public q2min As Double
-        Public SlabNodes As List(Of MeshNode)
-        Public SlabQuads As List(Of PlotterQuad)
-        Public Dx As List(Of Double)
-        Public Dy As List(Of Double)
-        Public Dz As List(Of Double)
-        Public Rx As List(Of Double)
-        Public Ry As List(Of Double)
-        Public Rz As List(Of Double)
-        Public Reaction As List(Of Double)
-        Public m11 As List(Of Double)
-        Public m22 As List(Of Double)
-        Public q1 As List(Of Double)
-        Public q2 As List(Of Double)
         ''' <summary>
         ''' Builds the slab as a prism: one copy of every mesh node on the top face and one on the
         ''' bottom face, with filled quads and wire edges between them. xg, yg and zg are added to

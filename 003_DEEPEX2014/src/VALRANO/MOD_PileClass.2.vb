@@ -1,18 +1,18 @@
-Imports VALRANO.MOD_HelicalPileResults
-Imports VALRANO.MOD_DesignSectionClass
-Imports VALRANO.MOD_3D_Project
-Imports VALRANO.MODgraphs
-Imports VALRANO.MODprojectInfo
-Imports VALRANO.MOD_PILE_DEEPFND
-Imports VALRANO.MOD_Helical
-Imports VALRANO.MOD_PileTypes
+Imports DEEPEX2014.MOD_HelicalPileResults
+Imports DEEPEX2014.MOD_DesignSectionClass
+Imports DEEPEX2014.MOD_3D_Project
+Imports DEEPEX2014.MODgraphs
+Imports DEEPEX2014.MODprojectInfo
+Imports DEEPEX2014.MOD_PILE_DEEPFND
+Imports DEEPEX2014.MOD_Helical
+Imports DEEPEX2014.MOD_PileTypes
 Imports System.Windows
 Imports System.Linq
 Imports MathNet.Numerics
 Imports System.Windows.Forms
 
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_PileClass
 
 

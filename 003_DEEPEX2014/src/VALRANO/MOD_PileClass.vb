@@ -2,13 +2,13 @@ Option Strict Off
 Option Explicit On
 
 Imports System.Drawing.Drawing2D
-Imports VALRANO.ModMain
-Imports VALRANO.MOD_TrapLoadGroup
-Imports VALRANO.MOD_PILE_DEEPFND
-Imports VALRANO.MOD_3D_Project
+Imports DEEPEX2014.ModMain
+Imports DEEPEX2014.MOD_TrapLoadGroup
+Imports DEEPEX2014.MOD_PILE_DEEPFND
+Imports DEEPEX2014.MOD_3D_Project
 Imports Microsoft.VisualBasic.CompilerServices
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_PileClass
     Partial Public Class Pile
         ''' <summary>

@@ -1,12 +1,12 @@
 Option Compare Binary
 Option Explicit On
 Option Strict Off
-Imports VALRANO.MOD_Main
-Imports VALRANO.MOD_ConsoleInterface
-Imports VALRANO.MOD_DefaultSoilProperties
+Imports DEEPEX2014.MOD_Main
+Imports DEEPEX2014.MOD_ConsoleInterface
+Imports DEEPEX2014.MOD_DefaultSoilProperties
 
 
-Namespace VALRANO
+Namespace DEEPEX2014
 
 Partial Module MOD_PileSettlementAnalysis
 

@@ -1,7 +1,7 @@
-Imports VALRANO.MOD_XmlResults
+Imports DEEPEX2014.MOD_XmlResults
 
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_PileSettlementAnalysis
     Partial Public Class PileAnalysisCalculator
         ''' <summary>

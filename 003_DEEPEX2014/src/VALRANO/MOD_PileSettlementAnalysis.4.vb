@@ -1,9 +1,9 @@
-Imports VALRANO.MOD_DesignSectionClass
-Imports VALRANO.MOD_HelicalPileResults
-Imports VALRANO.MOD_PILE_DEEPFND
+Imports DEEPEX2014.MOD_DesignSectionClass
+Imports DEEPEX2014.MOD_HelicalPileResults
+Imports DEEPEX2014.MOD_PILE_DEEPFND
 Imports Math = System.Math
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_PileSettlementAnalysis
     Partial Public Class PileAnalysisCalculator
 

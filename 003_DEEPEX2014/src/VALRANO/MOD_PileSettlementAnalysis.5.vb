@@ -1,28 +1,28 @@
-Imports VALRANO.MOD_3D_Layout_General
-Imports VALRANO.MOD_3D_OpenSees_Pile
-Imports VALRANO.MOD_BoringClass
-Imports VALRANO.MOD_CorrelationSoil
-Imports VALRANO.MOD_DesignSectionClass
-Imports VALRANO.MOD_HelicalAnchorAnalysisSettings
-Imports VALRANO.MOD_HelicalPileResults
-Imports VALRANO.MOD_HelicalPileAnalysisSettings
-Imports VALRANO.MODsoils
-Imports VALRANO.MOD_TorqueUC
-Imports VALRANO.MOD_PileHammer
-Imports VALRANO.MOD_Drivability
-Imports VALRANO.MOD_SoilCodes
-Imports VALRANO.MOD_OpenSees_Results
-Imports VALRANO.MOD_ConstitutiveModels
-Imports VALRANO.MOD_SiteResponse
-Imports VALRANO.MOD_LimitStates
-Imports VALRANO.MOD_PILE_DEEPFND
-Imports VALRANO.MOD_SPT
-Imports VALRANO.MOD_ImportCPT
-Imports VALRANO.MOD_XmlResults
-Imports VALRANO.MOD_3D_Project
-Imports VALRANO.MOD_3D_PIle_Advanced
+Imports DEEPEX2014.MOD_3D_Layout_General
+Imports DEEPEX2014.MOD_3D_OpenSees_Pile
+Imports DEEPEX2014.MOD_BoringClass
+Imports DEEPEX2014.MOD_CorrelationSoil
+Imports DEEPEX2014.MOD_DesignSectionClass
+Imports DEEPEX2014.MOD_HelicalAnchorAnalysisSettings
+Imports DEEPEX2014.MOD_HelicalPileResults
+Imports DEEPEX2014.MOD_HelicalPileAnalysisSettings
+Imports DEEPEX2014.MODsoils
+Imports DEEPEX2014.MOD_TorqueUC
+Imports DEEPEX2014.MOD_PileHammer
+Imports DEEPEX2014.MOD_Drivability
+Imports DEEPEX2014.MOD_SoilCodes
+Imports DEEPEX2014.MOD_OpenSees_Results
+Imports DEEPEX2014.MOD_ConstitutiveModels
+Imports DEEPEX2014.MOD_SiteResponse
+Imports DEEPEX2014.MOD_LimitStates
+Imports DEEPEX2014.MOD_PILE_DEEPFND
+Imports DEEPEX2014.MOD_SPT
+Imports DEEPEX2014.MOD_ImportCPT
+Imports DEEPEX2014.MOD_XmlResults
+Imports DEEPEX2014.MOD_3D_Project
+Imports DEEPEX2014.MOD_3D_PIle_Advanced
 
-Namespace VALRANO
+Namespace DEEPEX2014
 
     Partial Module MOD_PileSettlementAnalysis
 
@@ -33,7 +33,6 @@ Namespace VALRANO
             ''' Passed on to the basic stress point setup on every call, so it must be set before
             ''' SetAllStressPointsNH_FEM3D runs.
             ''' </summary>
-            Public OptpasfromFEM As Boolean
 
             ''' <summary>
             ''' Sets up the stress points for index MyN and adjusts them in numbered steps whose

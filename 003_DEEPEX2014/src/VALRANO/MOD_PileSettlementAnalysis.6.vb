@@ -4,18 +4,18 @@ Option Explicit On
 Imports System.Math
 Imports MathNet.Numerics.Integration
 Imports MathNet.Numerics
-Imports VALRANO.Mod_Math
-Imports VALRANO.MOD_Excel
-Imports VALRANO.MODprojectInfo
-Imports VALRANO.MODsoils
-Imports VALRANO.MODmaterials
-Imports VALRANO.MOD_SoilCodes
-Imports VALRANO.MOD_DesignSectionClass
-Imports VALRANO.MOD_BoringClass
-Imports VALRANO.MODstratigraphy
+Imports DEEPEX2014.Mod_Math
+Imports DEEPEX2014.MOD_Excel
+Imports DEEPEX2014.MODprojectInfo
+Imports DEEPEX2014.MODsoils
+Imports DEEPEX2014.MODmaterials
+Imports DEEPEX2014.MOD_SoilCodes
+Imports DEEPEX2014.MOD_DesignSectionClass
+Imports DEEPEX2014.MOD_BoringClass
+Imports DEEPEX2014.MODstratigraphy
 
 
-Namespace VALRANO
+Namespace DEEPEX2014
     Partial Module MOD_PileSettlementAnalysis
 
 

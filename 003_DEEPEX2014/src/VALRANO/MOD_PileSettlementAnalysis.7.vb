@@ -1,10 +1,10 @@
 Imports System.Math
 
 
-Imports VALRANO.MODprojectInfo
-Imports VALRANO.MODsoils
+Imports DEEPEX2014.MODprojectInfo
+Imports DEEPEX2014.MODsoils
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_PileSettlementAnalysis
     Partial Public Class PileAnalysisCalculator
 

@@ -1,19 +1,19 @@
 Imports MathNet.Numerics.Interpolation
-Imports VALRANO.MODsoils
+Imports DEEPEX2014.MODsoils
 Imports My.Resources
 Imports GeometryLibNet
 Imports System.Windows.Forms.VisualStyles.VisualStyleElement
-Imports VALRANO.MOD_Helical
-Imports VALRANO.MOD_HelicalPileResults
-Imports VALRANO.MOD_HelicalPileAnalysisSettings
-Imports VALRANO.MOD_DesignSectionClass
-Imports VALRANO.MOD_LoadGroup
-Imports VALRANO.modFHWATorque
-Imports VALRANO.MOD_PILE_DEEPFND
-Imports VALRANO.MOD_3D_Project
-Imports VALRANO.MOD_XmlResults
+Imports DEEPEX2014.MOD_Helical
+Imports DEEPEX2014.MOD_HelicalPileResults
+Imports DEEPEX2014.MOD_HelicalPileAnalysisSettings
+Imports DEEPEX2014.MOD_DesignSectionClass
+Imports DEEPEX2014.MOD_LoadGroup
+Imports DEEPEX2014.modFHWATorque
+Imports DEEPEX2014.MOD_PILE_DEEPFND
+Imports DEEPEX2014.MOD_3D_Project
+Imports DEEPEX2014.MOD_XmlResults
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_PileSettlementAnalysis
 
     'This class object contains variables only used during the calculation process for plate pullout

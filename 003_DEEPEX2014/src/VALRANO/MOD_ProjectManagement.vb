@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 Imports System.Drawing
 Imports System.Math
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_ProjectManagement
 
     Public Expenses As New List(Of GeneralExpense)

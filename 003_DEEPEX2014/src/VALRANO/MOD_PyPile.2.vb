@@ -1,20 +1,14 @@
-Imports VALRANO.MOD_HelicalPileAnalysisSettings
-Imports VALRANO.MOD_HelicalPileResults
-Imports VALRANO.MODprojectInfo
-Imports VALRANO.misModule
-Imports VALRANO.ModMain
+Imports DEEPEX2014.MOD_HelicalPileAnalysisSettings
+Imports DEEPEX2014.MOD_HelicalPileResults
+Imports DEEPEX2014.MODprojectInfo
+Imports DEEPEX2014.misModule
+Imports DEEPEX2014.ModMain
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_PyPile
 
     Partial Public Class PyPile
 
-        Public PileNodes As List(Of meshNodePY)
-        Dim PileElements, PYElements As List(Of meshElement)
-        Dim PointLoads As List(Of ForceLoad)
-        Public lateralinfo As LateralPileAnalysisAssumptions
-        Public DepthPushOver As Double
-        Dim theta As Single
 
         ''' <summary>
         ''' The index is appended to every file name so that each pile of a group writes its own set

@@ -1,13 +1,13 @@
 Option Strict Off
 Option Explicit On
 
-Imports VALRANO.MODprojectInfo
-Imports VALRANO.MOD_Concrete
+Imports DEEPEX2014.MODprojectInfo
+Imports DEEPEX2014.MOD_Concrete
 
-Imports VALRANO.MODmsgBox
-Imports VALRANO.MODprogress
+Imports DEEPEX2014.MODmsgBox
+Imports DEEPEX2014.MODprogress
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_RC_Slab
 
     Partial Public Class Slab_RC
@@ -638,26 +638,9 @@ Partial Module MOD_RC_Slab
         ''' 45, and L3 the middle run. L is the total bar length, and Points holds the two plotted
         ''' ends.
         ''' </summary>
-        Public R As Rebar
-        Public L1 As Double
-        Public L2 As Double
-        Public L3 As Double
-        Public L4 As Double
-        Public L5 As Double
-        Public L As Double
-        Public Points() As Node3D
-        Public Is_Extra As Boolean
-        Public Is_Inclined As Boolean
-        Public IsDefined As Boolean
-        Public Is_X_direction As Boolean
-        Public Place As Integer
-        Public Is_main As Boolean
         ''' <summary>
         ''' Spacing in section input units; doubled when straight and bent bars alternate.
         ''' </summary>
-        Public Distanse As Double
-        Public Group As Integer
-        Public Dist As Double
     End Class
 
 End Module

@@ -1,40 +1,18 @@
 #Region "Imports"
 
-Imports VALRANO.MOD_UnitConversions
-Imports VALRANO.ModMain
-Imports VALRANO.MOD_Concrete
+Imports DEEPEX2014.MOD_UnitConversions
+Imports DEEPEX2014.ModMain
+Imports DEEPEX2014.MOD_Concrete
 
 #End Region
 
-Namespace VALRANO
+Namespace DEEPEX2014
 
     Partial Module MOD_RC_Slab
 
 
         Partial Class Slab_Section
-            Public Name As String
-            Public Type As Integer
-            Public TypeStr As String
-            Public h As Double
-            Public d As Double
-            Public Dx As Double
-            Public Dy As Double
-            Public Beff As Double
-            Public Rx() As Rebar
-            Public Ry() As Rebar
-            Public C As Double
-            Public Edge_Is_Fixed As Boolean
-            Public Direction As Integer
-            Public Fc As Double
-            Public Fy As Double
-            Public Fcd As Double
-            Public Fyd As Double
-            Public ConcMatIndex As Integer
-            Public RebarMatIndex As Integer
 
-            Public S_add() As Double
-            Public S_x() As Double
-            Public S_y() As Double
             ''' <summary>
             ''' Reads one section from its XML node by element name and ignores names it does not
             ''' know. With On Error Resume Next, a value that fails to convert skips its assignment,
@@ -285,44 +263,24 @@ Namespace VALRANO
             ''' the Slab_Sec_ constants 0 to 4. Each load array has three entries, which the writer
             ''' labels left, center and right.
             ''' </summary>
-            Public Type As Integer
-            Public Lx As Double
-            Public Ly As Double
 
-            Public Sec_Index As Integer
-            Public Name_Elem As String
-            Public Node_index1 As Integer
-            Public Node_index2 As Integer
-            Public Node_index3 As Integer
-            Public Node_index4 As Integer
 
-            Public Loads_Defined_Slab As Boolean
 
             ''' <summary>
             ''' X_Edges takes the X_dir_ values 0 to 3 and Y_Edges the Y_dir_ values 4 to 7. The two
             ''' ranges do not overlap, so one value also shows its direction.
             ''' </summary>
-            Public X_Edges As Integer
-            Public Y_Edges As Integer
 
-            Public MainDirection As Integer
 
             Public MyPoly As New classPolygonSlice
-            Public Sections() As Slab_Section
             Public Points(3) As Node3D
 
-            Public DetailSec() As MOD_ConcreteDetailSection.ConcreteDetailedSection
 
-            Public Slab_Reinf() As Slab_Reinforcement
 
             '####################################################################
             'loads
 
-            Public Mx() As Double
-            Public Myy() As Double
 
-            Public Vx() As Double
-            Public Vy() As Double
 
             Public Const POS_CENTER As Integer = 0
             Public Const POS_TOP As Integer = 1

@@ -1,10 +1,10 @@
 Imports System.Math
 Imports MathNet.Numerics
-Imports VALRANO.MOD_ConcreteCode
-Imports VALRANO.MOD_ConcreteSections
+Imports DEEPEX2014.MOD_ConcreteCode
+Imports DEEPEX2014.MOD_ConcreteSections
 
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_RCsolver_Calculations
     Partial Public Class RCsolver
 

@@ -1,14 +1,14 @@
 Imports System.Math
-Imports VALRANO.MOD_Materials
-Imports VALRANO.MOD_Reports
-Imports VALRANO.MODprojectInfo
-Imports VALRANO.MOD_UnitConversions
-Imports VALRANO.MOD_XmlResults
-Imports VALRANO.MOD_ConcreteCode
-Imports VALRANO.MODpublicFunctions
-Imports VALRANO.MOD_settings
+Imports DEEPEX2014.MOD_Materials
+Imports DEEPEX2014.MOD_Reports
+Imports DEEPEX2014.MODprojectInfo
+Imports DEEPEX2014.MOD_UnitConversions
+Imports DEEPEX2014.MOD_XmlResults
+Imports DEEPEX2014.MOD_ConcreteCode
+Imports DEEPEX2014.MODpublicFunctions
+Imports DEEPEX2014.MOD_settings
 Imports Newtonsoft.Json
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_RCsolver_Calculations
     Partial Public Class RCsolver
 

@@ -1,21 +1,17 @@
 Imports System.Math
 Imports Clipper2Lib
-Imports VALRANO.Mod_Math
-Imports VALRANO.MOD_ConcreteCrvSection
-Imports VALRANO.MOD_ACIConcreteCode
-Imports VALRANO.MOD_ConcreteCode
-Imports VALRANO.MOD_LRFDConcreteCode
-Imports VALRANO.MOD_UnitConversions
-Imports VALRANO.ModMain
-Namespace VALRANO
+Imports DEEPEX2014.Mod_Math
+Imports DEEPEX2014.MOD_ConcreteCrvSection
+Imports DEEPEX2014.MOD_ACIConcreteCode
+Imports DEEPEX2014.MOD_ConcreteCode
+Imports DEEPEX2014.MOD_LRFDConcreteCode
+Imports DEEPEX2014.MOD_UnitConversions
+Imports DEEPEX2014.ModMain
+Namespace DEEPEX2014
 Partial Module MOD_RCsolver_Calculations
     Partial Public Class RCsolver
-        Public GeneralMode As Integer
 
-        Public Problem_Type As Integer
 
-        Public Const Code_AREMA_2015 = 27
-        Public IsCalculated As Boolean
         ''' <summary>
         ''' Returns the design shear capacity phi Vn of a circular column and sets V_RebarIsGood,
         ''' Smax1 and OUTtext. It may also clear MeetsSmax. When MyU is 2 or more, results come back

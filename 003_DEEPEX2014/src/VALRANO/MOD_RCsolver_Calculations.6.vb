@@ -1,16 +1,16 @@
 Option Explicit On
-Imports VALRANO.MOD_Beams_and_Slabs
-Imports VALRANO.MOD_AS_3600_67
-Imports VALRANO.MOD_EC2
-Imports VALRANO.MOD_XmlResults
-Imports VALRANO.MOD_ConcreteCode
-Imports VALRANO.MOD_Math
-Imports VALRANO.MOD_ACI
-Imports VALRANO.MOD_ConcreteSections
-Imports VALRANO.MOD_GRPD_Design_Codes
-Imports VALRANO.MOD_MathPrecision
+Imports DEEPEX2014.MOD_Beams_and_Slabs
+Imports DEEPEX2014.MOD_AS_3600_67
+Imports DEEPEX2014.MOD_EC2
+Imports DEEPEX2014.MOD_XmlResults
+Imports DEEPEX2014.MOD_ConcreteCode
+Imports DEEPEX2014.MOD_Math
+Imports DEEPEX2014.MOD_ACI
+Imports DEEPEX2014.MOD_ConcreteSections
+Imports DEEPEX2014.MOD_GRPD_Design_Codes
+Imports DEEPEX2014.MOD_MathPrecision
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_RCsolver_Calculations
 
     Partial Public Class RCsolver
@@ -76,7 +76,6 @@ Partial Module MOD_RCsolver_Calculations
 
         End Sub
 
-        Public Const CODE_NTC_2018 As Integer = 32
 
         Public Function ConcreteSection_ShearCapacity _
             (ByRef C As ConcreteSection, ByRef CC As ConcreteCode, ByRef MyXML As MyXML_Result, ByRef MyL As BeamLoad,

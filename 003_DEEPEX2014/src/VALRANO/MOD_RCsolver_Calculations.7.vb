@@ -1,8 +1,8 @@
 Imports System.Runtime.InteropServices
-Imports VALRANO.ModMain
+Imports DEEPEX2014.ModMain
 Imports MathNet
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_RCsolver_Calculations
 
     Partial Public Class RCsolver

@@ -1,12 +1,12 @@
-Imports VALRANO.RENVEVO_MATH
-Imports VALRANO.MOD_XmlResults
-Imports VALRANO.MOD_ConcreteSections
-Imports VALRANO.MOD_ConcreteCode
-Imports VALRANO.MODprojectInfo
-Imports VALRANO.MOD_YieldPoints
-Imports VALRANO.MOD_StressStrain
+Imports DEEPEX2014.RENVEVO_MATH
+Imports DEEPEX2014.MOD_XmlResults
+Imports DEEPEX2014.MOD_ConcreteSections
+Imports DEEPEX2014.MOD_ConcreteCode
+Imports DEEPEX2014.MODprojectInfo
+Imports DEEPEX2014.MOD_YieldPoints
+Imports DEEPEX2014.MOD_StressStrain
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_RCsolver_Calculations
 
     Partial Public Class RCsolver

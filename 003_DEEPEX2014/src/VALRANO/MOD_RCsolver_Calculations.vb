@@ -1,21 +1,20 @@
 Imports System.Math
-Imports VALRANO.VALRANO
+Imports DEEPEX2014.DEEPEX2014
 Imports MathNet.Numerics
-Imports VALRANO.MODeurocodes
-Imports VALRANO.MODeurocodes.RCsolverEurocodes
-Imports VALRANO.MODcyprus.CyprusNAD
-Imports VALRANO.MODgreece.GreeceNAD
-Imports VALRANO.MODromania.RomaniaNAD
-Imports VALRANO.MODromania
-Imports VALRANO.MOD_XmlResults
+Imports DEEPEX2014.MODeurocodes
+Imports DEEPEX2014.MODeurocodes.RCsolverEurocodes
+Imports DEEPEX2014.MODcyprus.CyprusNAD
+Imports DEEPEX2014.MODgreece.GreeceNAD
+Imports DEEPEX2014.MODromania.RomaniaNAD
+Imports DEEPEX2014.MODromania
+Imports DEEPEX2014.MOD_XmlResults
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_RCsolver_Calculations
     Partial Public Class RCsolver
         ''' <summary>
         ''' Used as the pad width of the area part in reinforcement option strings.
         ''' </summary>
-        Public Const Code_EC2_Finish As Integer = 12
 
 #Region "Optimze a Concrete Section with minimum and maximum reinforcement spacing and RETURN True if a solution found"
         ''' <summary>

@@ -1,13 +1,13 @@
-Imports VALRANO.MODsectionInfo
-Imports VALRANO.MODwallTypes
-Imports VALRANO.MOD_ConcreteSections
+Imports DEEPEX2014.MODsectionInfo
+Imports DEEPEX2014.MODwallTypes
+Imports DEEPEX2014.MOD_ConcreteSections
 Imports System.Drawing.Drawing2D
-Imports VALRANO.MOD_SoilCodes
-Imports VALRANO.Mod_FiniteElement
-Imports VALRANO.SectionLine
-Imports VALRANO.MOD_DeepCalculator
+Imports DEEPEX2014.MOD_SoilCodes
+Imports DEEPEX2014.Mod_FiniteElement
+Imports DEEPEX2014.SectionLine
+Imports DEEPEX2014.MOD_DeepCalculator
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_RT_WALL
 
     ''' <summary>

@@ -1,14 +1,14 @@
 Imports System.Threading.Thread
-Imports VALRANO.SectionLine
-Imports VALRANO.MOD_ConcreteSections
+Imports DEEPEX2014.SectionLine
+Imports DEEPEX2014.MOD_ConcreteSections
 Imports System.Drawing.Drawing2D
-Imports VALRANO.MOD_SoilCodes
-Imports VALRANO.MOD_WallResults
-Imports VALRANO.Mod_FiniteElement
-Imports VALRANO.MOD_DeepCalculator
-Imports VALRANO.MODsectionInfo
+Imports DEEPEX2014.MOD_SoilCodes
+Imports DEEPEX2014.MOD_WallResults
+Imports DEEPEX2014.Mod_FiniteElement
+Imports DEEPEX2014.MOD_DeepCalculator
+Imports DEEPEX2014.MODsectionInfo
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_RT_WALL
 
     ''' <summary>

@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_RT_WALL
     
     Public Function Fhorizontal_VSliceSoil(ByRef TYPP As Integer, ByRef ST As MOD_StageClass.Stage, _

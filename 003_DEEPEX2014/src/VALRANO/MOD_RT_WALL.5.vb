@@ -1,9 +1,9 @@
-Imports VALRANO.MOD_ConcreteSections
+Imports DEEPEX2014.MOD_ConcreteSections
 Imports MathNet.Numerics.Random
 Imports MathNet.Numerics.Statistics
 Imports Networker
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_RT_WALL
 
     ''' <summary>
@@ -113,45 +113,14 @@ Partial Module MOD_RT_WALL
     End Sub
 
     Partial Public Class RT_Wall
-        Public Name As String
-        Public H As Double
-        Public B As Double
-        Public UseBackSlope As Boolean
-        Public UseFrontSlope As Boolean
-        Public Xs As Double
-        Public Ys As Double
-        Public Ts As Double
-        Public TstemExtend As Double
-        Public UseKey As Boolean
-        Public Xk As Double
-        Public Yk As Double
-        Public Tk As Double
-        Public Xh As Double
-        Public Th As Double
-        Public Xt As Double
-        Public Tt As Double
-        Public x() As Double
-        Public y() As Double
-        Public RL() As RT_Line
 
         'REB-
         Public RebarSets As New List(Of ReinforcementSet)
         Public REB_Shrink As Rebar = New Rebar
         Public REB_ShrinkS As Double
-        Public REB_ShrinkAS As Double
         Public REB_ShrX() As RT_ShrinkageRline
-        Public iTopL As Integer
-        Public iTopR As Integer
-        Public IboTR As Integer
-        Public iKey1 As Integer
-        Public iKey2 As Integer
 
 
-        Public UseStem As Boolean
-        Public UseToe As Boolean
-        Public UseHeel As Boolean
-        Public DrainBackFace As Boolean
-        Public UseDriveAtBackEdge As Boolean
 
         Public Mtoe() As Double
         Public Mheel() As Double
@@ -212,26 +181,15 @@ Partial Module MOD_RT_WALL
         Public Qmax_FU() As Double
         Public Wsoil() As Double 'REB
 
-        Public ConcMatIndex As Integer
-        Public ConcSteelIndex As Integer
         Public UseGFRP As Boolean
         Public GFRPmatIndex As Integer
-        Public Type As Integer
 
-        Public MyResults As RT_Wall_Results
-        Public MyBlockResults() As BlockStageGroupResults
 
         '-----------------SEGMENTAL BLOCKS---------------------
-        Public SpaceH As Double
-        Public WidthH As Double
-        Public Spass As Double
-        Public Sact As Double
-        Public useUserPTS As Boolean
         Public UserPT As New List(Of Dpoint)
         '-------------------END SEGMENTAL BLOCK----------------
 
         'New Additions
-        Public GeneralType As Integer
         Public Const Type_GravityWall As Integer = 0
         Public Const Type_Pier As Integer = 1
         Public Const Type_Abutment As Integer = 2
@@ -241,10 +199,8 @@ Partial Module MOD_RT_WALL
 
         'Pier- OPTIONS
         Public Piles As New List(Of FootingPile)
-        Public PilesAreFixed As Boolean
 
         'Abutment OPTIONS
-        Public AbutmentWidth As Double
 
         'Quay Wall options
         Public InfillZones As New List(Of InfillZone)
@@ -256,20 +212,16 @@ Partial Module MOD_RT_WALL
         Public Quay_Tfloor As Double = 3
 
         'Options for segmental BLock
-        Public UseCap As Boolean
         Public h1_cap As Double = 3
         Public h2_cap As Double = 3
         Public L1_cap As Double = 10
         Public L2_cap As Double = 5
-        Public CopeTop As Boolean
-        Public Hcope As Double
         Public AngleCope As Double = 45
 
         Public Blocks As New List(Of MOD_SegmentalBlock.SegmentalBlock)
         Public Galleries As New List(Of DrainageGallery) 'To be applied to any footing, for rainfall collection
 
 
-        Public UserHasKey As Boolean
         ''' <summary>
         ''' A new wall starts with no user key and a default name. Its array members stay Nothing
         ''' until they are set.
@@ -317,10 +269,10 @@ Partial Module MOD_RT_WALL
 
 
         Function FindMaxX() As Double
-            Return VALRANO.Mod_Math.Array_FindMax(x)
+            Return DEEPEX2014.Mod_Math.Array_FindMax(x)
         End Function
         Function FindMinX() As Double
-            Return VALRANO.Mod_Math.Array_FindMin(x)
+            Return DEEPEX2014.Mod_Math.Array_FindMin(x)
         End Function
         Function FindXcenter() As Double
             Dim minx As Double = FindMinX()
@@ -371,7 +323,7 @@ Partial Module MOD_RT_WALL
             End If
 
             ' All other walls use the area of the x, y polygon.
-            Return VALRANO.Mod_Math.Region_Area(x, y, False)
+            Return DEEPEX2014.Mod_Math.Region_Area(x, y, False)
         End Function
         'XML 
         Public Shared Sub WriteXMLlist(ByRef w As System.Xml.XmlWriter, ByRef GENNAME As String, ByRef L As List(Of RT_Wall))

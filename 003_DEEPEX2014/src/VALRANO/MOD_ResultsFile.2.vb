@@ -1,9 +1,9 @@
-Imports VALRANO.MOD_WallTemplate
-Imports VALRANO.MOD_DesignSections
-Imports VALRANO.MODprojectInfo
-Imports VALRANO.MOD_WallResults
+Imports DEEPEX2014.MOD_WallTemplate
+Imports DEEPEX2014.MOD_DesignSections
+Imports DEEPEX2014.MODprojectInfo
+Imports DEEPEX2014.MOD_WallResults
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_ResultsFile
     Partial Class ResultsFile
 

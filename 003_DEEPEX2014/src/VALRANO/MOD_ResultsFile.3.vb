@@ -1,6 +1,6 @@
 Option Strict Off
 Option Explicit On
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_ResultsFile
 
     Partial Public Class ResultsFile

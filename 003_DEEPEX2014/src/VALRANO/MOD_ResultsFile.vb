@@ -1,15 +1,14 @@
-Imports VALRANO.MOD_WallTemplate
-Imports VALRANO.MOD_WallResults
-Imports VALRANO.MOD_WallResults.FrictionResults
+Imports DEEPEX2014.MOD_WallTemplate
+Imports DEEPEX2014.MOD_WallResults
+Imports DEEPEX2014.MOD_WallResults.FrictionResults
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_ResultsFile
     Partial Public Class ResultsFile
         ''' <summary>
         ''' Read by the catch path of WriteWallTableResultsToText to size the progress jump. The
         ''' methods' locals of the same name do not write to it.
         ''' </summary>
-        Public nST As Integer
 
 
         ''' <summary>

@@ -5,10 +5,10 @@ Imports GMap.NET
 Imports GMap.NET.MapProviders
 Imports Newtonsoft.Json
 
-Namespace VALRANO
-Module MOD_RoutingTransportation
+Namespace DEEPEX2014
+Public Module MOD_RoutingTransportation
 #Region "Input Data"
-    Class PointOfInterest
+    Public Class PointOfInterest
         Public TYPE As Integer
         Public OWNER_TYPE As Integer
         Public OWNER_TAG As String

@@ -5,8 +5,8 @@ Imports System.Drawing.Drawing2D
 Imports System.Drawing.Pen
 Imports System.Collections.Generic
 Imports System.Math
-Namespace VALRANO
-Module MOD_Sections
+Namespace DEEPEX2014
+Public Module MOD_Sections
 
     ''' <summary>
     ''' Returns every HatchStyle name; a layer's MyHatch must be one of them for BoringQuick.Draw to

@@ -2,34 +2,20 @@
 
 Imports System.Math
 
-Imports VALRANO.MOD_Conc
-Imports VALRANO.MOD_FEM
-Imports VALRANO.MOD_FOS
-Imports VALRANO.MOD_Import
-Imports VALRANO.MOD_Table
-Imports VALRANO.MOD_Utility
-Imports VALRANO.ModFTool
+Imports DEEPEX2014.MOD_Conc
+Imports DEEPEX2014.MOD_FEM
+Imports DEEPEX2014.MOD_FOS
+Imports DEEPEX2014.MOD_Import
+Imports DEEPEX2014.MOD_Table
+Imports DEEPEX2014.MOD_Utility
+Imports DEEPEX2014.ModFTool
 
 #End Region
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_SegmentalLining
     Partial Public Class TunnelGasketResults
-        Public BoltTension As Double
-        Public BoltShear As Double
-        Public BoltTallow As Double
-        Public BoltStressCheck As Double
-        Public F0 As Double 'initial load applied to the gasket'
-        Public dxRelax As Double 'xShrinkage'
-        Public Frelax As Double 'post gaskect load after 30% relax'
-        Public gap As Double 'gap between segments' 20241030 changed gap to unique positive double, referred to the round pipe edge
-        Public offset As Double
-        Public relaxPercent As Double 'percentage of relaxation as per supplier request'
-        Public MaxPressure As Double 'max reservoir pressure'
-        Public LF As Double
-        Public BurstRes As List(Of TunnelGaksetBurstingResults)
 
-        Public MyXML As MOD_XmlResults.MyXML_Result
 
 
         Public Sub ReadXML(ByRef wn As Xml.XmlNodeList)

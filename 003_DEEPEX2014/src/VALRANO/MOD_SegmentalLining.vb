@@ -1,15 +1,15 @@
-Imports VALRANO.modBOX
-Imports VALRANO.MOD_BH
-Imports VALRANO.MOD_RC_Slab
-Imports VALRANO.MOD_GLB
+Imports DEEPEX2014.modBOX
+Imports DEEPEX2014.MOD_BH
+Imports DEEPEX2014.MOD_RC_Slab
+Imports DEEPEX2014.MOD_GLB
 Imports OpenTK.Graphics.OpenGL
-Imports VALRANO.MOD_DRUCKER
+Imports DEEPEX2014.MOD_DRUCKER
 Imports Clipper2Lib
-Imports VALRANO.MOD_RC2
-Imports VALRANO.VALRANO_XLQ
+Imports DEEPEX2014.MOD_RC2
+Imports DEEPEX2014.VALRANO_XLQ
 Imports System.Buffers.Text
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_SegmentalLining
 
     ''' <summary>
@@ -228,24 +228,16 @@ Partial Module MOD_SegmentalLining
 
     Partial Public Class TunnelRingTemplate
         Public NAME As String = "New ring template"
-        Public TAG As String
 
         Public SEGS As New List(Of SegmentalLiningPositioned)
-        Public T As Double 'SHELL THICKNESS
-        Public Length As Double
         ''' <summary>
         ''' Holds one of the IsTapered_NONE, IsTapered_Offset or IsTapered_Angles values.
         ''' </summary>
-        Public IsTapered As Integer
         Public Const IsTapered_NONE = 0
         Public Const IsTapered_Offset = 1
         Public Const IsTapered_Angles = 2
         Public TaperAngleDeg As Double
 
-        Public TaperOffsetDX As Double 'REPLACING RAD1 AND RAD2 NOW AS IT IS WHAT WE NEED TO GET A TAPER
-        Public TaperDirectionFromVertical As Double
-        Public D As Double 'outer diameter DOESNT BELONG TO SEGMENTS ALONE
-        Public RADIUS_TYPE As Integer 'DOESNT BELONG TO SEGMENTS ALONE
         Public MinOffsetDeg As Double = 0.0R 'offset angle do NOT GET IT CONFUSED WTIH Radius
         Public MinTurnRadius As Double = 197.0R 'MIN TURNING RADIUS NOT  in order to ask each segment to turn
         'in practice this is just added to the center segment tp tune a circle!

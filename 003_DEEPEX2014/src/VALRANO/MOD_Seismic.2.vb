@@ -1,6 +1,6 @@
 Option Explicit On
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_Seismic
     ''' <summary>
     ''' Computes the earthquake increment of earth pressure on the loaded side (left when DR_SIDE

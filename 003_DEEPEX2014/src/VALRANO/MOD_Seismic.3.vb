@@ -1,6 +1,6 @@
-Imports VALRANO.MOD_DeepCalculator
+Imports DEEPEX2014.MOD_DeepCalculator
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_Seismic
 
 

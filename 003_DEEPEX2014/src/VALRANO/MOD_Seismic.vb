@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On
 
 Imports System.Math
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_Seismic
 
     ''' <summary>

@@ -1,11 +1,11 @@
 #Region "Imports"
 
-Imports VALRANO
+Imports DEEPEX2014
 Imports System.Xml
 Imports GeometryLibNet.DoubleGeometry.Math
 
 #End Region
-Namespace VALRANO
+Namespace DEEPEX2014
 Module MOD_SizeFactor
     Public Class SizeFactor
         Public Use As Boolean

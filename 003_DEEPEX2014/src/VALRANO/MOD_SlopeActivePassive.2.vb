@@ -1,20 +1,11 @@
 Option Strict Off
 Option Explicit On
-Imports VALRANO.ModMain
-Imports VALRANO.MOD_DeepCalculator
-Namespace VALRANO
+Imports DEEPEX2014.ModMain
+Imports DEEPEX2014.MOD_DeepCalculator
+Namespace DEEPEX2014
 Partial Module MOD_SlopeActivePassive
     Partial Public Class CriticalFailureSearch : Inherits SlidingSurface
 
-        Public SlopeStabIsCalculated As Boolean
-        Public SLPcrit As SlopePoint
-        Public MyDXtol As Double
-        Public Is3D As Boolean
-        Public Width3D As Double
-        Public RC_Side As Double
-        Public UseSVE3DLimit As Boolean
-        Public SVE3Dmax As Double
-        Public IncludeNailsInRes As Boolean
 
         '*****************************************************************************************************************
         'This full version of the subroutine calculates the critical passive failure surface by means of 

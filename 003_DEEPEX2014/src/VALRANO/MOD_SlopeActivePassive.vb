@@ -1,24 +1,14 @@
-Imports ValraNo.MOD_EquivalentFluidPressureRegion
-Imports ValraNo.MODsoils
+Imports DEEPEX2014.MOD_EquivalentFluidPressureRegion
+Imports DEEPEX2014.MODsoils
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_SlopeActivePassive
 
     Partial Class CriticalFailureSearch
         Inherits SlidingSurface
 
-        Public PTbase As Dpoint
-        Public XlimitMIN As Double
-        Public XlimitMAX As Double
-        Public nPoints As Integer 'here is because it is input by the user in sheeting and shoring project; number of circles in each row
-        Public MyDXstart As Double 'Radious step value-uses PTbase and XlimitMin or XlimitMax
-        Public DXslice As Double 'DX step size for slope slicing
 
-        Public SL As SlopeSearch
-        Public FX As Double 'accumulate thrust///
-        Public Zact As Double
 
-        Public ThrustIsCalculated As Boolean
         Public Sub AnalyzeSlopeStabilityCaseSoilOnly(ByRef MyN As Integer, ByRef DS As DesignSection, ByRef tempUserCode As General_SoilCode, ByRef DR_Side As Integer, ByRef MyB As Boring,
                                                      ByRef MySoils As List(Of Soil),
                                                      ByRef SS As SlopeSearch, ByRef SLP As SlopePoint, ByRef R As Double,

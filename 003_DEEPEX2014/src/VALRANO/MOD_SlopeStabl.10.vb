@@ -1,17 +1,12 @@
-Imports VALRANO.MOD_SlopeStabl.SlidingSurface
+Imports DEEPEX2014.MOD_SlopeStabl.SlidingSurface
 
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_SlopeStabl
 
 
     Partial Public Class SlidingSurface
 
-        Private LocalRefinementSlidingSurface As SlidingSurface
-        Private MyPSOSwarm() As PSO_Particle
-        Private MyPSOStats As PSO_Statistics
-        Private GlobalBestFS As Double
-        Private GlobalBestSlidingSurface As SlidingSurface
 
 #Region "Particle Swarm Optimization (PSO)"
 

@@ -1,12 +1,12 @@
 Imports System.Math
-Imports VALRANO.MOD_3D_Project
-Imports VALRANO.MOD_ConcreteSections
-Imports VALRANO.MOD_CrossSectionGeometry
-Imports VALRANO.MOD_DesignSectionClass
-Imports VALRANO.MOD_WallResults
-Imports VALRANO.MOD_XYLine
+Imports DEEPEX2014.MOD_3D_Project
+Imports DEEPEX2014.MOD_ConcreteSections
+Imports DEEPEX2014.MOD_CrossSectionGeometry
+Imports DEEPEX2014.MOD_DesignSectionClass
+Imports DEEPEX2014.MOD_WallResults
+Imports DEEPEX2014.MOD_XYLine
 
-Namespace VALRANO
+Namespace DEEPEX2014
 
 Partial Module MOD_SlopeStabl
 

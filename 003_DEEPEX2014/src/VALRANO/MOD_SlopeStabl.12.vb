@@ -1,144 +1,49 @@
 Imports System.Dynamic
 Imports System.Net.Security
 Imports System.Security.Claims
-Imports VALRANO.MOD_DeepCalculator
-Imports VALRANO.MOD_HoekBrown
-Imports VALRANO.MOD_SlopeDefinition
+Imports DEEPEX2014.MOD_DeepCalculator
+Imports DEEPEX2014.MOD_HoekBrown
+Imports DEEPEX2014.MOD_SlopeDefinition
 Imports MathNet.Numerics
 Imports MathNet.Numerics.Optimization.LineSearch
 Imports Newtonsoft.Json.Linq
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_SlopeStabl
     Partial Public Class SlopeSlice
         ''' <summary>
         ''' One slice of a trial slip surface. Suffix 1 or L means the Xs1 end and suffix 2 or R
         ''' means the Xs2 end, as seen looking up slope.
         ''' </summary>
-        Public Index As Integer
         'Geometry
-        Public Xs1 As Double 'coordinate of left end
-        Public Xs2 As Double 'coordinate of right end
-        Public Zs1 As Double 'top null if outside of m_soils domain
-        Public Zs2 As Double
-        Public an As Double 'angle of slices left to right
-        Public anDIR As Double 'angle of slices, negative for reverse direction
-        Public aTdir As Double
-        Public SinAn As Double 'sine value of bottom angle for computational purposes
-        Public R As Double 'radius from center of rotation for moment calculations
         Public Narm As Double 'length of normal for moment calculations
-        Public DX As Double 'difference in X between ends
-        Public L As Double 'length of slope base
         Public Lt As Double 'length of slope top
-        Public ZT1 As Double 'top of soil or beginning of water
-        Public ZT2 As Double 'top of soil or beginning of water
-        Public aT As Double 'angle of watertable to horizontal
-        Public Wn As Double 'weight of slice  
-        Public Zcw As Double 'center of weight
-        Public N As Double 'normal force of inclined L
-        Public UbF As Double 'uplift force at base
-        Public UtF As Double 'uplift force at top
 
         'wall cross section data
-        Public tB As Double
-        Public tBtiebacks As Double
         Public TpTiebacks As Double 'T-Prestress Load with safety factor
         Public nTiebacks As Double 'number of tiebacks intersection
-        Public IntersectsRTwall As Boolean
 
         'soil parameters
-        Public FR As Double
-        Public c As Double
         'side 1 left side
-        Public FR1 As Double 'left side tangen phi angle average
-        Public c1 As Double
-        Public SoilType1 As Integer
-        Public HB_StrengthModel1 As Integer
-        Public Qu1 As Double
-        Public a_hb1 As Double
-        Public m_hb1 As Double
-        Public s_hb1 As Double
-        Public GSI_1 As Double
-        Public mi1 As Double
-        Public dhb1 As Double
         'side 2
-        Public FR2 As Double 'average
-        Public c2 As Double
-        Public SoilType2 As Integer
-        Public HB_StrengthModel2 As Integer
-        Public Qu2 As Double
-        Public a_hb2 As Double
-        Public m_hb2 As Double
-        Public s_hb2 As Double
-        Public GSI_2 As Double
-        Public mi2 As Double
-        Public dhb2 As Double
 
         'water data
-        Public ULF As Double 'uplift force side 1
-        Public YWL_EL As Double
-        Public YWR_EL As Double
-        Public Yul As Double
-        Public URF As Double 'water face force left side
-        Public Yur As Double
-        Public QsurY As Double
-        Public QsurX As Double
         'supports
-        Public FsupY As Double
-        Public FsupX As Double
-        Public EiL As Double 'iterslice force reaction left side
-        Public EiR As Double 'iterslice force reaction right side
-        Public DELTA_FEx As Double
         Public ZeiL As Double
         Public ZeiR As Double
-        Public TL As Double
-        Public TR As Double
         'equivalent forces from earthquake loading
-        Public SFX As Double 'initial failure mass equilibrum in x-direction
         Public SFY As Double 'initial failure mass equilibrum in y-direction
-        Public MFX As Double 'net mechanical forces exerted by geomaterial on slope exterior
-        Public Ax As Double 'seismic coefficients
-        Public Az As Double
-        Public FEQ_X As Double
-        Public FEQ_Y As Double
 
         'vertical soil stresses
-        Public sveL As Double
-        Public sveR As Double
         Public svtL As Double
         Public svtR As Double
-        Public ubL As Double
-        Public ubR As Double
-        Public utL As Double
-        Public utR As Double
-        Public uWaveTL As Double 'wave top pressure
-        Public uWaveTR As Double
-        Public uTwave As Double 'del water from wave slice
         'variables for wall interaction
         Public WallIndex As Integer
         Public WallIntersected As Boolean 'indicates intersection with slope
-        Public MP_F_xL As Double 'xL
-        Public MP_F_xR As Double 'xR
         'force back calculations
-        Public SUM_FX As Double
-        Public SUM_FY As Double
-        Public DR_Side As Integer
         Public Hi As Double
-        Public SideL_Z() As Double
-        Public SideL_FR() As Double
-        Public SideL_c() As Double
-        Public SideL_SVE() As Double
-        Public SideL_Ko() As Double
-        Public SideR_Z() As Double
-        Public SideR_FR() As Double
-        Public SideR_c() As Double
-        Public SideR_SVE() As Double
-        Public SideR_Ko() As Double
 
         'nails
-        Public Nnails As Double
-        Public FrNail As Double 'frictional force
-        Public tBnails As Double
         '--------------------------------------------------------------------------------------------
         Public Sub SetSliceParameters(ByRef DS As DesignSection, ByRef MyB As Boring, ByVal MyN As Integer, ByRef MySoils As List(Of Soil), ByRef tempUserCode As General_SoilCode, ByRef DR_Side As Integer, ByRef tempEcho As String, ByVal OptionSetCoordinates As Boolean,
                                            ByRef OptionSetLeftSide As Boolean, ByRef OptionSetRightSide As Boolean, ByRef OptionIncludeWaterOnSides As Boolean, ByRef UseCustomLineMode As Boolean, ByRef UseSlopeCodeB As Boolean,

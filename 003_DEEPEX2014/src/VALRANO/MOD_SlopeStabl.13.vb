@@ -1,13 +1,9 @@
 Option Strict Off
-Namespace VALRANO
+Namespace DEEPEX2014
 
 Partial Module MOD_SlopeStabl
 
     Partial Public Class SlopeSlice
-        Public Nsigma1 As Double
-        Public Nsigma2 As Double
-        Public tBase1 As Double
-        Public tBase2 As Double
         Public tSideL As Double
         Public tSideR As Double
         Public eSideL As Double

@@ -1,22 +1,22 @@
 Option Strict Off
 Option Explicit On
-Imports VALRANO.ModMain
-Imports VALRANO.Mod_Math
-Imports VALRANO.MOD_3D_Project
-Imports VALRANO.MOD_DesignSectionClass
+Imports DEEPEX2014.ModMain
+Imports DEEPEX2014.Mod_Math
+Imports DEEPEX2014.MOD_3D_Project
+Imports DEEPEX2014.MOD_DesignSectionClass
 Imports Microsoft.VisualBasic.ApplicationServices
 Imports Clipper2Lib
 Imports System.Text.Json
 Imports Microsoft.Extensions.Logging
 Imports System.Text.Encodings.Web
 Imports System.Text.Unicode
-Imports VALRANO.MOD_SoilCodes
+Imports DEEPEX2014.MOD_SoilCodes
 Imports System.Windows.Forms
-Imports VALRANO.MOD_Loads
-Imports VALRANO.MOD_Concrete
-Imports VALRANO.MOD_Materials
-Imports VALRANO.MOD_ConcreteSections
-Namespace VALRANO
+Imports DEEPEX2014.MOD_Loads
+Imports DEEPEX2014.MOD_Concrete
+Imports DEEPEX2014.MOD_Materials
+Imports DEEPEX2014.MOD_ConcreteSections
+Namespace DEEPEX2014
 Partial Module MOD_SlopeStabl
 
 
@@ -25,39 +25,11 @@ Partial Module MOD_SlopeStabl
         ''' Arrays with one index are per stage, sized like IsActive. Arrays with two are (nail,
         ''' stage), sharing the nail index of DS.SoilNails.
         ''' </summary>
-        Public SlabIndex As Integer
-        Public IsActive() As Boolean
-        Public L As ModBorings.SurfaceLine 'Line
-        Public IncludeInShearCap() As Boolean
-        Public IsPermanent As Boolean
-        Public VmaxXX() As Double
-        Public VmaxYY() As Double
-        Public FS_STR() As Double
-        Public MyTopLoads() As MOD_Loads.BeamLoad
-        Public MyBotLoads() As MOD_Loads.BeamLoad
-        Public BM_CheckXX() As MOD_Concrete.Concrete_Check
-        Public BM_CheckYY() As MOD_Concrete.Concrete_Check
 
         ''' <summary>
         ''' Sh and Sv keep the spacings of the nail that governs each stage's span and nail moments.
         ''' </summary>
-        Public Sh() As Double
-        Public Sv() As Double
 
-        Public Inail(,) As Boolean
-        Public ShALL(,) As Double
-        Public SvALL(,) As Double
-        Public FnailInt(,) As Double
-        Public FnailNormal(,) As Double
-        Public PaNail(,) As Double
-        Public CF(,) As Double
-        Public MHmaxSpan(,) As Double
-        Public MHmaxNail(,) As Double
-        Public MVmaxSpan(,) As Double
-        Public MVmaxNail(,) As Double
-        Public VshearH(,) As Double
-        Public VshearV(,) As Double
-        Public MyAngV(,) As Double
 
 
         Public Sub Copy(ByRef F1 As List(Of SoilNailFacing), ByRef F2 As List(Of SoilNailFacing))

@@ -4,9 +4,9 @@ Option Explicit On
 Imports Microsoft.VisualBasic.DateAndTime
 Imports System.Math
 Imports System.Drawing
-Imports VALRANO.MOD_DesignSectionClass
+Imports DEEPEX2014.MOD_DesignSectionClass
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_SlopeStabl
 
     ''' <summary>

@@ -1,12 +1,12 @@
 Option Strict Off
 
 Imports Microsoft.VisualBasic.FileIO
-Imports VALRANO.ModBorings
-Imports VALRANO.DBM_Stability
-Imports VALRANO.MODsoils
-Imports VALRANO.MOD_StageClass
+Imports DEEPEX2014.ModBorings
+Imports DEEPEX2014.DBM_Stability
+Imports DEEPEX2014.MODsoils
+Imports DEEPEX2014.MOD_StageClass
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_SlopeStabl
 
 #Disable Warning BC42105 ' Function doesn't return a value on all code paths

@@ -5,7 +5,7 @@ Imports System.Windows.Forms
 
 #End Region
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_SlopeStabl
 
     Partial Public Class SlidingSurface

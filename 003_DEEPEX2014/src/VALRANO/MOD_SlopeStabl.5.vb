@@ -6,7 +6,7 @@ Imports System.Math
 Imports System.Threading.Thread
 Imports DEEPEX_LINK
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_SlopeStabl
 
     Partial Public Class SlidingSurface

@@ -1,6 +1,6 @@
-Imports VALRANO.ModMain
+Imports DEEPEX2014.ModMain
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_SlopeStabl
 
     Partial Public Class SlidingSurface

@@ -4,9 +4,9 @@ Option Explicit On
 Imports Clipper2Lib
 Imports Newtonsoft.Json
 Imports ZedGraph
-Imports VALRANO.ModMain
+Imports DEEPEX2014.ModMain
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_SlopeStabl
 
     Partial Class SlidingSurface

@@ -1,12 +1,12 @@
 Option Strict Off
 Option Explicit On
 Imports Microsoft.VisualBasic.Strings
-Imports VALRANO.MODGlobal
-Imports VALRANO.MOD_Tiebacks
-Imports VALRANO.MOD_Supports
-Imports VALRANO.MOD_3D_Project
-Imports VALRANO.MOD_SoilCodes
-Namespace VALRANO
+Imports DEEPEX2014.MODGlobal
+Imports DEEPEX2014.MOD_Tiebacks
+Imports DEEPEX2014.MOD_Supports
+Imports DEEPEX2014.MOD_3D_Project
+Imports DEEPEX2014.MOD_SoilCodes
+Namespace DEEPEX2014
 Partial Module MOD_SlopeStabl
 
 

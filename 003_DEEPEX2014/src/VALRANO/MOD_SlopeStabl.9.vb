@@ -1,25 +1,22 @@
-Imports VALRANO.MOD_DesignSectionClass
-Imports VALRANO.ModMain
-Imports VALRANO.ModBorings
-Imports VALRANO.MOD_SoilCodes
-Imports VALRANO.MOD_BoringClass
-Imports VALRANO.MODsoils
-Imports VALRANO.MOD_3D_Project
-Imports VALRANO.MOD_NodeClass
-Imports VALRANO.MOD_ScratchWriter
-Imports VALRANO.Mod_Math
+Imports DEEPEX2014.MOD_DesignSectionClass
+Imports DEEPEX2014.ModMain
+Imports DEEPEX2014.ModBorings
+Imports DEEPEX2014.MOD_SoilCodes
+Imports DEEPEX2014.MOD_BoringClass
+Imports DEEPEX2014.MODsoils
+Imports DEEPEX2014.MOD_3D_Project
+Imports DEEPEX2014.MOD_NodeClass
+Imports DEEPEX2014.MOD_ScratchWriter
+Imports DEEPEX2014.Mod_Math
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_SlopeStabl
     Partial Public Class SlidingSurface
         Private SurfaceValidationMap As Dictionary(Of SurfaceLine, Boolean)
-        Private MyPSOParams As PSO_Parameters
-        Private GlobalBestSurface As SurfaceLine
         ''' <summary>
         ''' The instance PSO methods draw from PSO_Random, while the Shared methods use Rnd, so
         ''' seeding one does not affect the other.
         ''' </summary>
-        Private PSO_Random As Random
 
         Public Shared Sub ForceExplorationOfBoundaries(ByRef TrialSurface As SurfaceLine, ByRef SL As SlopeSearch, iteration As Integer, maxIterations As Integer)
             Try

@@ -1,29 +1,16 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_SoilCodes
 
     ''' <summary>
     ''' These two values are also written as GeneralCodeMode by the AREMA presets: 21 for the
     ''' factored set and 20 for ASD. Renumbering them changes those presets.
     ''' </summary>
-    Public Const CANADIAN_CASE_2_CRANE = 20, CANADIAN_CASE_3_CRANE = 21
-    Public Const AREMA_GROUP_I = 25
-    Public Const AREMA_GROUP_IA = 26
-    Public Const AREMA_GROUP_II = 27
-    Public Const AREMA_GROUP_III = 28
-    Public Const AREMA_GROUP_IV = 29
-    Public Const AREMA_GROUP_V = 30
-    Public Const AREMA_GROUP_VI = 31
-    Public Const AREMA_GROUP_VII = 32
-    Public Const AREMA_GROUP_VIII = 33
-    Public Const AREMA_GROUP_IX = 34
 
     ''' <summary>
     ''' Only the first and last ASD codes are named. The ASD preset loops over every value between
     ''' them and sizes its case list from their difference, so moving either end changes the number
     ''' of cases.
     ''' </summary>
-    Public Const AREMA_GROUP_I_ASD = 62
-    Public Const AREMA_GROUP_IX_ASD = 70
     ' InfoRef: RENVEVO_2010\Load_and_FS_Codes.vb
     Public Sub Set_BS_EC7_Standard_AndAccidental(ByRef S1 As General_SoilCode)
         ' Fills three cases, 0 to 2, so this argument is the highest case index rather than a

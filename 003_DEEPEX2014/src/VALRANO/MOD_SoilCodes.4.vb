@@ -1,11 +1,9 @@
 Imports System.Collections.Generic
 Imports System.Linq
-Imports VALRANO
+Imports DEEPEX2014
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_SoilCodes
-    Public Const AASHTO_2010_ServiceIII As Integer = 10
-    Public Const AASHTO_2010_ServiceIV As Integer = 11
     Public Const AASHTO_2010_FatigueI As Integer = 12
 
     ''' <summary>

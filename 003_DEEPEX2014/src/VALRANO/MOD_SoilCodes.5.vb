@@ -1,10 +1,10 @@
 Option Strict Off
 Option Explicit On
 
-Imports VALRANO.MOD_RipRapClass
-Imports VALRANO.MOD_3D_Project
+Imports DEEPEX2014.MOD_RipRapClass
+Imports DEEPEX2014.MOD_3D_Project
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_SoilCodes
 
     Partial Public Class GeneralCodeMode
@@ -14,37 +14,11 @@ Partial Module MOD_SoilCodes
         ''' design setting and the safety factors passed to design sections and tiebacks. Fields not
         ''' set by a preset keep their type defaults (0, False or Nothing).
         ''' </summary>
-        Public name As String
-        Public CodeIndex_Soil As Integer
-        Public UsesSoilCode As Boolean
-        Public CodeIndex_Timber As Integer
-        Public CodeIndex_Wall_STEEL As Integer
-        Public CodeIndex_Wall_CONC As Integer
-        Public CodeIndex_SupportALL_STEEL As Integer
-        Public CodeIndex_SupportULT_STEEL As Integer
-        Public CodeIndex_SupportALL_CONC As Integer
-        Public CodeIndex_SupportULT_CONC As Integer
-        Public Members_DES As Integer
-        Public FS_ULT As Double
-        Public FS_ULTservice As Double
-        Public FS_GEO As Double
-        Public AllowUserToDeleteAddDS As Boolean
-        Public ApplyConcreteServiceCodeB As Boolean
-        Public HasFS_GeoCustomRecommendations As Boolean
         ''' <summary>
         ''' FS_GeoRecommend and FS_GeoDescribe are parallel arrays of equal length. They are only
         ''' allocated when HasFS_GeoCustomRecommendations is set (case 4); otherwise they are
         ''' Nothing.
         ''' </summary>
-        Public FS_GeoRecommend As Double()
-        Public FS_GeoDescribe As String()
-        Public FS_MinClassicToe As Double
-        Public FS_MinClassicToeCantilever As Double
-        Public Use_CustomFSallSTRtiebacks As Boolean
-        Public FS_TiebackSTR As Double
-        Public FS_TiebackSTRhighstrength As Double
-        Public PreferredBearingCapEquation As Integer
-        Public RiskAnalysisMethod As Integer
 
         ''' <summary>
         ''' Fills GC with every preset. GC is ByRef because it is resized here, and the caller

@@ -1,7 +1,7 @@
-Imports VALRANO.UNSTABLE_GLOBAL
-Imports VALRANO.MOD_GLOBAL
+Imports DEEPEX2014.UNSTABLE_GLOBAL
+Imports DEEPEX2014.MOD_GLOBAL
 Imports System.Xml.Serialization
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_SoilCodes
     '**************************************************************
     '***           CALTRANS 2012 

@@ -1,5 +1,5 @@
 Option Strict On
-Namespace VALRANO
+Namespace DEEPEX2014
 
 Module MOD_SoilStatPoint
 

@@ -1,15 +1,6 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_StageClass
     Partial Public Class Stage
-        Public Name As String
-        Public SurfaceL() As ModMain.Dpoint
-        Public SurfaceR() As ModMain.Dpoint
-        Public Water As MODwater.GroundWaterStageData
-        Public DR_PRESS As ModMain.CustomPressureEnvelope
-        Public UPRESSL As ModMain.CustomPressureEnvelope
-        Public UPRESSR As ModMain.CustomPressureEnvelope
-        Public IncludeInReport As Boolean
-        Public BaseWallIsActive As Boolean
 
         ''' <summary>
         ''' Values are written into ST2's existing envelope objects, so ST2.DR_PRESS, UPRESSL and

@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_StageClass
     Partial Public Class Stage
         ''' <summary>

@@ -3,7 +3,7 @@ Imports Clipper2Lib
 Imports System.Net.Http
 Imports System.Data.SqlClient
 Imports System.Text.Json
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_SteelBeamCalculator
     Partial Public Class SteelBeamCalculator
 

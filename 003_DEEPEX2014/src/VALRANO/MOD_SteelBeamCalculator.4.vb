@@ -1,6 +1,6 @@
-Imports VALRANO.MODprojectInfo.ProjectInformation
-Imports VALRANO.MOD_XmlResults.MyXML_Result
-Namespace VALRANO
+Imports DEEPEX2014.MODprojectInfo.ProjectInformation
+Imports DEEPEX2014.MOD_XmlResults.MyXML_Result
+Namespace DEEPEX2014
 Partial Module MOD_SteelBeamCalculator
     Partial Public Class SteelBeamCalculator
 

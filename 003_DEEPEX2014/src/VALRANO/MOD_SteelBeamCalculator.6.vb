@@ -1,10 +1,10 @@
-Imports VALRANO.MOD_SteelBeams
-Imports VALRANO.Constant_CodeVariables
-Imports VALRANO.MOD_XmlResults
-Imports VALRANO.MOD_SteelCodes
-Imports VALRANO.Calculate_BeamCalculatorModule
-Imports VALRANO.Constant_CodeVariables.AISC_360_16_G3
-Namespace VALRANO
+Imports DEEPEX2014.MOD_SteelBeams
+Imports DEEPEX2014.Constant_CodeVariables
+Imports DEEPEX2014.MOD_XmlResults
+Imports DEEPEX2014.MOD_SteelCodes
+Imports DEEPEX2014.Calculate_BeamCalculatorModule
+Imports DEEPEX2014.Constant_CodeVariables.AISC_360_16_G3
+Namespace DEEPEX2014
 Partial Module MOD_SteelBeamCalculator
     Partial Class SteelBeamCalculator
         ''' <summary>

@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_SteelBeamCalculator
     Partial Public Class SteelBeamCalculator
 

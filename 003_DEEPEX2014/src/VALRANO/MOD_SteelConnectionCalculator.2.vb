@@ -3,7 +3,7 @@ Option Explicit On
 Imports System.Data.SqlClient
 Imports DeepEx
 
-Namespace VALRANO
+Namespace DEEPEX2014
 
 Partial Module MOD_SteelConnectionCalculator
 

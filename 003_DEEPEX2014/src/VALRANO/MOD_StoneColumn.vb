@@ -1,8 +1,8 @@
 Imports System.Xml
-Imports VALRANO.MOD_SoilZone
-Imports VALRANO
-Namespace VALRANO
-Module MOD_StoneColumn
+Imports DEEPEX2014.MOD_SoilZone
+Imports DEEPEX2014
+Namespace DEEPEX2014
+Public Module MOD_StoneColumn
 #Region "Class Definitions"
     Public Class StoneColumn
         Public Name As String

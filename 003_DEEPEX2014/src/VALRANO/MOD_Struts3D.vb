@@ -1,27 +1,10 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_Struts3D
     Partial Public Class Strut3DD
 
 
-        Public Name As String                       'Strut name
-        Public SP_Index As Integer                  'Index referring to Strut_SectionPreDefinedList
-        Public StrutSectionType As Integer          'Integer to discriminate if the strut section is a user defined one or a prefinite section
 
 
-        Public HYDcomponents As List(Of HYDstrutComponent)  ' components of stay in order from left to right
-        Public N1 As Integer 'Start node index
-        Public UseWaleN1 As Boolean 'Use Wale point at start node N1
-        Public WL1_Index As Integer 'Index referring to current list of Wale segments
-        Public N2 As Integer 'End node index
-        Public UseWaleN2 As Boolean 'Use Wale point at end node N2
-        Public WL2_Index As Integer 'Index referring to current list of Wale segments
-        Public IsActive() As Boolean
-        Public GENERALTYPE As Integer
-        Public MySupport As Support
-        Public LengthPTS As List(Of StrutLengthPoint)
-        Public Tag As String
-        Public EndConnectionItemTag As String
-        Public StartConnectionItemTag As String
 
 
         Public Function OptimizeFromAvailableSectionList(ByRef MySTRS() As Strut, ByRef MyIndex As Integer, ByRef DS As DesignSection, ByRef OptAutoSelect As Boolean, ByRef OptimizeConnections As Boolean, ByRef P3 As Project3D_Deep, Optional ByVal ratMaxToLimit As Double = 1.0) As Integer

@@ -1,13 +1,8 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_SubwayAlignment
 
 
     Partial Public Class SubwayAlignment
-        Public MyDetect As DetectionPath
-        Public MyDetect2d As DetectionPath
-        Public UseVerticalProfiles As Boolean
-        Public VerticalProfiles As List(Of VerticalAlignmentCollection)
-        Public ConstructionSections As List(Of SubwayConstructionSection)
 
 #Region "Multiple"
         ''' <summary>

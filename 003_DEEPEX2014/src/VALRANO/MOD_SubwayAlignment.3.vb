@@ -5,15 +5,11 @@ Imports Clipper2Lib
 Imports GMap.NET.Projections
 Imports System.Text.Json
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_SubwayAlignment
 
     Partial Public Class AlignmentNode
 
-        Public Point As MOD_RC_Slab.Node3D
-        Public GroundEL As Double
-        Public Shape As Integer
-        Public StationX As Double
         ''' <summary>
         ''' L is replaced by a new list. Only "AlignmentNode" elements are read, and other siblings
         ''' are ignored.
@@ -81,7 +77,6 @@ Partial Module MOD_SubwayAlignment
 
 
     Partial Public Class StationTemplate
-        Public Name As String
 
 
         Public Multiplier As Integer = 10
@@ -91,29 +86,22 @@ Partial Module MOD_SubwayAlignment
         Public Points As New List(Of AlignmentNode)
 
         Public Depth As Double = 0
-        Public EL_BASE As Double '-------------------------------elevation of the laseman
 
-        Public GENERAL_SHAPE_TYPE As Integer '-------------------not used in code find description in the first class
         Public Const Shape_Rectangle As Integer = 0
         Public Const Shape_Arc As Integer = 1
         Public Const Shape_User As Integer = 2
 
 
-        Public width As Double
-        Public Length As Double
-        Public Radius As Double
         Public ArcNumber As Integer = 0
         Public MyDetect As New MOD_NewDrawingFunctions.DetectionPath
         Public StationLengthPosition As Double
 
         Public MyColor As Color = Color.DarkViolet
-        Public CONSTRUCTION_TYPE As Integer
         Public Const TYPE_SOE As Integer = 0
         Public Const TYPE_SINGLE_TUNNEL As Integer = 1
         Public Const TYPE_SEM_TUNNEL_DOUBLE As Integer = 2
 
         '-----------------TYPE_SINGLE_TUNNEL or TYPE_SEM_TUNNEL_DOUBLE
-        Public TUNNEL_SECTION_TAG As String                '------------------calculation of support takes into account the studs of this crossection
         Public WALL_SECTION_TAG As String = ""                '------------------PreCalculated properties of the best suited stud. Otherwise we look them up by section tag anyway...
         Public TYPE_SUPPORT As Integer = 1
         Public WALL_EMBED_TYPE As Integer = 0
@@ -125,7 +113,6 @@ Partial Module MOD_SubwayAlignment
         Public Const RelationToTunnel_OnTop As Integer = 1  '-------- for the tunnels we want them not to be damaged by the excavation
         Public Const RelationToTunnel_Adjacent As Integer = 2 ' For drop inlets at the sides of rectangular sections
         '-----------cross section preferences--------------------
-        Public SupportElMode As Integer
         Public Const SupportMode_AUTO As Integer = 0
         Public Const SupportMode_USER_EL As Integer = 1
         Public Const SupportMode_USER_H As Integer = 2
@@ -142,7 +129,6 @@ Partial Module MOD_SubwayAlignment
         Public Const WallTypeModeAvailable As Integer = 1
         Public Const WallTypeModeUser As Integer = 2
         Public WallTypeUser As Integer = 2
-        Public LocationIsFixed As Boolean
 
         Public Sub New()
         End Sub

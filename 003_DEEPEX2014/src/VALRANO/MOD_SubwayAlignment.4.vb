@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_SubwayAlignment
 
     Partial Public Class SubwayOptionNodes
@@ -6,15 +6,10 @@ Partial Module MOD_SubwayAlignment
         ''' Holds one road-following path between two station candidates. The A and B indexes are
         ''' positions in the StationList the option was built from.
         ''' </summary>
-        Public CandidateAIndex As Int32
-        Public CandidateBIndex As Int32
-        Public NodeList As List(Of Node3D)
-        Public ConnectionA As Int32 '-1 den omle 0, roada pointin girişi olmayan', |                     1 ise aksine
         ''' <summary>
         ''' Code sets this to 0 when StationsConnectionCheck returned 1 (B passed as PT_IN, PT_OUT)
         ''' and to 1 when it returned 2 (B's points swapped).
         ''' </summary>
-        Public ConnectionB As Int32 '-1 den omle 0, roadb pointin girişi olmayan'  |                     1 ise aksine
         ''' <summary>
         ''' pointinCanA indexes RoadRef, PT_IN, PT_OUT and ST of candidate A together. pointinCanB
         ''' does the same for B.

@@ -1,9 +1,9 @@
 Imports OpenTK
-Imports ValraNo.MOD_RC_Slab
-Imports ValraNo.MOD_SubwayAlignmentOptimization
+Imports DEEPEX2014.MOD_RC_Slab
+Imports DEEPEX2014.MOD_SubwayAlignmentOptimization
 Imports DeepExLinkCsharp
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_SubwayAlignment
 
 

@@ -1,22 +1,8 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_SubwayAlignment
 
     Partial Public Class SubwayAlignment
 
-        Public Points As System.Collections.Generic.List(Of AlignmentNode)
-        Public Multiplier As Integer
-        Public Stations As System.Collections.Generic.List(Of StationTemplate)
-        Public selectedstations As System.Collections.Generic.List(Of StationTemplate)
-        Public selectedstationsWithPoint As System.Collections.Generic.List(Of StationTemplate)
-        Public selectedstationsArc As System.Collections.Generic.List(Of StationTemplate)
-        Public selectchangepoint As Node3D
-        Public rotatingcenters As System.Collections.Generic.List(Of AlignmentNode)
-        Public movingstationlists As System.Collections.Generic.List(Of Integer)
-        Public movingstationlistspoint As System.Collections.Generic.List(Of Integer)
-        Public movingstationlistsArc As System.Collections.Generic.List(Of Integer)
-        Public listoferrors As System.Collections.Generic.List(Of Double)
-        Public arcdistance As System.Collections.Generic.List(Of Double)
-        Public anglearc As System.Collections.Generic.List(Of Double)
 
         ''' <summary>
         ''' Rebuilds every selection list for the node at selectedpoint. selectchangepoint must

@@ -1,7 +1,7 @@
-Imports VALRANO.MOD_TRACE
-Imports VALRANO.MOD_FileStreams
-Namespace VALRANO
-Module MOD_SubwayOperationalCost
+Imports DEEPEX2014.MOD_TRACE
+Imports DEEPEX2014.MOD_FileStreams
+Namespace DEEPEX2014
+Public Module MOD_SubwayOperationalCost
 
     ''' <summary>
     ''' Maintains the Estimated costs for a subway alignment

@@ -1,9 +1,9 @@
-Imports VALRANO.Mod_Math
+Imports DEEPEX2014.Mod_Math
 Imports System.Drawing.Drawing2D
-Imports VALRANO.MODprojectInfo
-Imports VALRANO.MOD_XML
-Namespace VALRANO
-Module MOD_SupportElement
+Imports DEEPEX2014.MODprojectInfo
+Imports DEEPEX2014.MOD_XML
+Namespace DEEPEX2014
+Public Module MOD_SupportElement
 
     ''' <summary>
     ''' One support item with its per-stage inputs. It keeps a Support model and a FootingPile model

@@ -1,21 +1,17 @@
-Imports VALRANO.MOD_3D_Project
-Imports VALRANO.MOD_ConcreteSection
-Imports VALRANO.MOD_Geogrids
-Imports VALRANO.MOD_SoilCodes
-Imports VALRANO.MOD_SoilReinforcement
-Imports VALRANO.MOD_XmlResults
+Imports DEEPEX2014.MOD_3D_Project
+Imports DEEPEX2014.MOD_ConcreteSection
+Imports DEEPEX2014.MOD_Geogrids
+Imports DEEPEX2014.MOD_SoilCodes
+Imports DEEPEX2014.MOD_SoilReinforcement
+Imports DEEPEX2014.MOD_XmlResults
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_Supports
     Partial Class Support
         ''' <summary>
         ''' This function reads 8 as steel strips, 9 as geogrids and 10 as geotextiles, and Index
         ''' picks the matching entry in P3.
         ''' </summary>
-        Public Type As Integer
-        Public Index As Integer
-        Public S As Double
-        Public MyXML() As MOD_XmlResults.MyXML_Result
 
 #Region "Equations"
 

@@ -4,8 +4,8 @@ Imports System
 Imports System.Collections.Generic
 Imports System.Linq
 
-Imports VALRANO
-Namespace VALRANO
+Imports DEEPEX2014
+Namespace DEEPEX2014
 Partial Module MOD_Supports
 
 
@@ -16,48 +16,6 @@ Partial Module MOD_Supports
         ''' All per-stage arrays are indexed by stage number and are kept at the same upper bound by
         ''' AddStage.
         ''' </summary>
-        Public IsActive() As Boolean              'TRUE when this support is active in this stage
-        Public Fx() As Double                     'Support force in this stage (kN/m')        ( positive for Tension (fixed ends) or Compression (Fixed Walls), negative when sliding)
-        Public FxBasic() As Double                'Support "basic" force in this stage  (kN/m')       ( positive for Tension (fixed ends) or Compression (Fixed Walls), negative when sliding)
-        Public IsPrestressed() As Boolean
-        Public Prestress() As Double              'Applied prestress P at this support  (kN/m')
-        Public IsFixedatWall() As Boolean
-        Public IsFixedatEnd() As Boolean          'IsFixedatEnd[I] is TRUE for a tension (ground, tieback, single pile, ...) support; is FALSE for a prop (bottom of beam) - Pile Group support
-        Public AutoLength() As Boolean
-        Public ResultsExist() As Boolean          'TRUE when this support has results to show after the calculations of the present stage, possibly in an array box
-        Public wL() As Double                     'Distance of the support from the retaining wall (if it is fixed there) or the position of the (fixed) support (m) 
-        Public ThermalE() As Double
-        Public Temperature() As Double
-        Public StressCheck() As Double
-        Public Pall() As Double                   ' the required rock bolt group capacity (kN)
-        Public Pult() As Double                   ' factored load needed to calculate the required bolt size
-        Public PallSTR() As Double               ' the available rock bolt group capacity (kN)
-        Public PallGEO() As Double
-        Public PultSTR() As Double
-        Public PultGEO() As Double
-        Public Pthermal() As Double
-        Public RmaxDYNAMIC() As Double
-        Public RminDYNAMIC() As Double
-        Public ML() As Double                     ' moment  force at left of cap (kN.m/m)
-        Public MR() As Double                     'moment  force at right of cap (kN.m/m)
-        Public MLfactored() As Double             'factored moment  force at left of cap (kN.m/m)
-        Public MRfactored() As Double             'factored moment  force at right of cap (kN.m/m)
-        Public MxULTtop() As Double               'top face reinf area
-        Public VL() As Double                     'shear  force at left of cap (kN.m/m)
-        Public VR() As Double                     'shear  force at right of cap (kN.m/m)
-        Public VLfactored() As Double             'shear  force at left of cap (kN.m/m)
-        Public VRfactored() As Double             'shear  force at right of cap (kN.m/m)
-        Public VultL() As Double
-        Public VultR() As Double
-        Public TreatSlabAsPlug() As Boolean
-        Public uBottom() As Double
-        Public CapGEOcalc() As String
-        Public CapSTRcalc() As String
-        Public PaccidentY() As Double
-        Public PaccidentH() As Double
-        Public SoilReinfStageParam As List(Of SoilReinforcementStageParameters)
-        Public MSE_Eccentricity() As Double
-        Public MSE_DirectFSsliding() As Double
 
         ''' <summary>
         ''' Extends every per-stage array to upper bound MyN and fills slot MyN from stage MyN - 1.

@@ -1,12 +1,8 @@
-Imports VALRANO.ModMain
+Imports DEEPEX2014.ModMain
 Imports DeepExLink
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_Surcharges
     Partial Public Class UniformAreaSurcharge
-        Public IsActive() As Boolean
-        Public IsPerm As Boolean
-        Public X() As Double        'X,Y
-        Public Y() As Double
         ''' <summary>
         ''' Finds where the section through (Xint, Yint) at angle THETArad crosses this polygon and
         ''' returns the crossing positions, clamped to [Xmin, Xmax], in xPoints. If both end
@@ -534,25 +530,6 @@ Partial Module MOD_Surcharges
         End Function
     End Class
     Partial Public Class SurchargeGrid
-        Public Name As String
-        Public DX As Double
-        Public DY As Double
-        Public nX As Integer
-        Public nY As Integer
-        Public Xo As Double
-        Public Yo As Double
-        Public Zo As Double
-        Public THETA As Double
-        Public IsRect As Boolean
-        Public IsActive() As Boolean
-        Public x(,) As Double
-        Public y(,) As Double
-        Public z(,) As Double
-        Public qZ(,,) As Double
-        Public u(,,) As Double
-        Public sVT(,,) As Double
-        Public sVE(,,) As Double
-        Public v(,) As Double
         Public Sub New(ByVal tempS As String, ByVal MyN As Integer, ByVal nST As Integer, ByVal nX As Integer, ByVal ny As Integer, ByVal X1 As Double, ByVal Y1 As Double, ByVal Z1 As Double, ByVal DX1 As Double, ByVal DY1 As Double, ByVal THETA1 As Double, GeneratePointsB As Boolean)
 
             Name = tempS

@@ -1,5 +1,5 @@
-Namespace VALRANO
-Module MOD_Tiebacks
+Namespace DEEPEX2014
+Public Module MOD_Tiebacks
 
     Public ShowTiebackDimensions As Boolean = False
     ''' <summary>
@@ -12,7 +12,7 @@ Module MOD_Tiebacks
     ''' One tieback section. The codes handled in ReturnTiebackDescription are 0 strand, 1 bar, 2
     ''' user area, 3 micropile with pipe, 4 micropile with H beam.
     ''' </summary>
-    Structure Tieback
+    Public Structure Tieback
 
         Dim Name As String 'tieback name
         Dim StrandColor As Color 'strand color

@@ -1,19 +1,13 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_TiltMeter
 
 
     Partial Public Class SensorCollection
 
-        Public Name As String
-        Public Sensors As List(Of SensorChannel)
-        Public Readings As List(Of SensorCompleteReading)
-        Public ProcessedData As List(Of SensorProcessedResults)
         ''' <summary>
         ''' Passed on to processed series elsewhere; extensometer pair series take their marker and
         ''' colour from the channel instead.
         ''' </summary>
-        Public MyMarker As Integer
-        Public MyColor As Color
 
         ''' <summary>
         ''' For each channel, finds the lowest and highest VALUE and DELTA across all readings. Each
@@ -70,10 +64,10 @@ Partial Module MOD_TiltMeter
             If Me.Sensors.Count = 0 Then Exit Sub
             Dim ii As Integer = Me.Readings.Count - 1
             Dim FROMSVR As New SensorProcessedResults
-            FROMSVR.TYPE = VALRANO.MOD_TiltMeter.SensorProcessedResults.EnumSensorProcessedResult.EnumAngleDeg
+            FROMSVR.TYPE = DEEPEX2014.MOD_TiltMeter.SensorProcessedResults.EnumSensorProcessedResult.EnumAngleDeg
             ReDim FROMSVR.val(0 To ii)
             Dim BRG As New SensorProcessedResults
-            BRG.TYPE = VALRANO.MOD_TiltMeter.SensorProcessedResults.EnumSensorProcessedResult.EnumAngleDir
+            BRG.TYPE = DEEPEX2014.MOD_TiltMeter.SensorProcessedResults.EnumSensorProcessedResult.EnumAngleDir
             ReDim BRG.val(0 To ii)
 
             Dim ixIndex As Integer = -1
@@ -82,11 +76,11 @@ Partial Module MOD_TiltMeter
             ' When several channels share a type, the last one in the list is used.
             For i As Integer = 0 To Me.Sensors.Count - 1
                 Select Case Me.Sensors(i).TYPE
-                    Case VALRANO.MOD_TiltMeter.SensorChannel.EnumCHANNELTYPE._EnumSTG
+                    Case DEEPEX2014.MOD_TiltMeter.SensorChannel.EnumCHANNELTYPE._EnumSTG
                         iTIndex = i
-                    Case VALRANO.MOD_TiltMeter.SensorChannel.EnumCHANNELTYPE._EnumTiltX
+                    Case DEEPEX2014.MOD_TiltMeter.SensorChannel.EnumCHANNELTYPE._EnumTiltX
                         ixIndex = i
-                    Case VALRANO.MOD_TiltMeter.SensorChannel.EnumCHANNELTYPE._EnumTiltY
+                    Case DEEPEX2014.MOD_TiltMeter.SensorChannel.EnumCHANNELTYPE._EnumTiltY
                         iyIndex = i
                 End Select
             Next
@@ -175,9 +169,9 @@ Partial Module MOD_TiltMeter
             For i As Integer = 0 To Me.Sensors.Count - 1
                 Select Case Me.Sensors(i).TYPE
 
-                    Case VALRANO.MOD_TiltMeter.SensorChannel.EnumCHANNELTYPE._EnumSTG
+                    Case DEEPEX2014.MOD_TiltMeter.SensorChannel.EnumCHANNELTYPE._EnumSTG
                         iTIndex = i
-                    Case VALRANO.MOD_TiltMeter.SensorChannel.EnumCHANNELTYPE._EnumLOADCELL
+                    Case DEEPEX2014.MOD_TiltMeter.SensorChannel.EnumCHANNELTYPE._EnumLOADCELL
                         ixIndex = i
 
                 End Select
@@ -262,11 +256,11 @@ Partial Module MOD_TiltMeter
             For i As Integer = 0 To Me.Sensors.Count - 1
                 Select Case Me.Sensors(i).TYPE
 
-                    Case VALRANO.MOD_TiltMeter.SensorChannel.EnumCHANNELTYPE._EnumThermistor
+                    Case DEEPEX2014.MOD_TiltMeter.SensorChannel.EnumCHANNELTYPE._EnumThermistor
                         iyIndex.Add(i)
-                    Case VALRANO.MOD_TiltMeter.SensorChannel.EnumCHANNELTYPE._EnumCrack
+                    Case DEEPEX2014.MOD_TiltMeter.SensorChannel.EnumCHANNELTYPE._EnumCrack
                         ixIndex.Add(i)
-                    Case VALRANO.MOD_TiltMeter.SensorChannel.EnumCHANNELTYPE._EnumOtherchannels
+                    Case DEEPEX2014.MOD_TiltMeter.SensorChannel.EnumCHANNELTYPE._EnumOtherchannels
                         iOTHERIndex.Add(i)
 
                 End Select
@@ -385,11 +379,11 @@ Partial Module MOD_TiltMeter
             For i As Integer = 0 To Me.Sensors.Count - 1
                 Select Case Me.Sensors(i).TYPE
 
-                    Case VALRANO.MOD_TiltMeter.SensorChannel.EnumCHANNELTYPE._EnumTHERMISTOR
+                    Case DEEPEX2014.MOD_TiltMeter.SensorChannel.EnumCHANNELTYPE._EnumTHERMISTOR
                         iyIndex.Add(i)
-                    Case VALRANO.MOD_TiltMeter.SensorChannel.EnumCHANNELTYPE._EnumUltraSP
+                    Case DEEPEX2014.MOD_TiltMeter.SensorChannel.EnumCHANNELTYPE._EnumUltraSP
                         ixIndex.Add(i)
-                    Case VALRANO.MOD_TiltMeter.SensorChannel.EnumCHANNELTYPE._EnumOtherchannels
+                    Case DEEPEX2014.MOD_TiltMeter.SensorChannel.EnumCHANNELTYPE._EnumOtherchannels
                         iOTHERIndex.Add(i)
 
                 End Select
@@ -509,11 +503,11 @@ Partial Module MOD_TiltMeter
             For i As Integer = 0 To Me.Sensors.Count - 1
                 Select Case Me.Sensors(i).TYPE
 
-                    Case VALRANO.MOD_TiltMeter.SensorChannel.EnumCHANNELTYPE._EnumTHERMISTOR
+                    Case DEEPEX2014.MOD_TiltMeter.SensorChannel.EnumCHANNELTYPE._EnumTHERMISTOR
                         iyIndex.Add(i)
-                    Case VALRANO.MOD_TiltMeter.SensorChannel.EnumCHANNELTYPE._enumExtensometer
+                    Case DEEPEX2014.MOD_TiltMeter.SensorChannel.EnumCHANNELTYPE._enumExtensometer
                         ixIndex.Add(i)
-                    Case VALRANO.MOD_TiltMeter.SensorChannel.EnumCHANNELTYPE._EnumOtherchannels
+                    Case DEEPEX2014.MOD_TiltMeter.SensorChannel.EnumCHANNELTYPE._EnumOtherchannels
                         iOTHERIndex.Add(i)
 
                 End Select
@@ -612,7 +606,7 @@ Partial Module MOD_TiltMeter
                 Dim BASEIND As Integer = ixIndex.Item(0)
                 For i As Integer = 1 To ixIndex.Count - 1
                     Dim FROMSVR As New SensorProcessedResults
-                    FROMSVR.TYPE = VALRANO.MOD_TiltMeter.SensorProcessedResults.EnumSensorProcessedResult.EnumExtensBleaf
+                    FROMSVR.TYPE = DEEPEX2014.MOD_TiltMeter.SensorProcessedResults.EnumSensorProcessedResult.EnumExtensBleaf
                     ReDim FROMSVR.val(0 To ii)
                     ind = ixIndex.Item(i)
                     FROMSVR.Describe = Me.Sensors.Item(ind).Name & "-" & Me.Sensors.Item(BASEIND).Name

@@ -2,10 +2,10 @@ Imports System.Drawing.Drawing2D
 Imports System.Windows.Forms
 
 Imports ValriLix
-Imports VALRANO.CalnotoCad
+Imports DEEPEX2014.CalnotoCad
 
-Namespace VALRANO
-Module MOD_TopoMonitoringDrawing
+Namespace DEEPEX2014
+Public Module MOD_TopoMonitoringDrawing
     Public Class TopoMonitoringDrawing
         Public Shared MaxDX As Double = 1
 
@@ -182,7 +182,7 @@ Module MOD_TopoMonitoringDrawing
             BaseSIZE *= 0.5
             BaseSIZE *= PlanDrawScale
             Dim r1 As Integer = Math.Max(BaseSIZE * MyG.ScaleX, 2)
-            r1 = System.Math.Min(r1, VALRANO.MOD_TiltMeter.SensorCollection.PixelSizeMax)
+            r1 = System.Math.Min(r1, DEEPEX2014.MOD_TiltMeter.SensorCollection.PixelSizeMax)
             Dim PixelSizeCircle = r1
 
             Dim MyBTXT As Brush = New SolidBrush(FrontColor)
@@ -444,7 +444,7 @@ Module MOD_TopoMonitoringDrawing
             DrawPlanPentagonNoFill(g, BackColor, Color.Black, MyG, MyI, X, Y, GRP, 2, True, tc.Name, 0, 0)
         End Sub
 
-        Public Shared Sub DrawTopoConnectorDSdisplacements(ByRef tc As VALRANO.MOD_TopoPointConnector.TopoPointConnectorDS, ByRef g As Graphics, ByRef Xo As Integer, ByRef Yo As Integer, ByRef MyG As MODgraphs.GraphSetting, ByRef MyI As MODprojectInfo.ProjectInformation, ByRef MyS As MOD_InclinoViewer.Saite, ByRef MyDate As Date, ByRef ScaleDX As Double, ByRef ResList As List(Of Integer), ByRef DS As MOD_DesignSectionClass.DesignSection)
+        Public Shared Sub DrawTopoConnectorDSdisplacements(ByRef tc As DEEPEX2014.MOD_TopoPointConnector.TopoPointConnectorDS, ByRef g As Graphics, ByRef Xo As Integer, ByRef Yo As Integer, ByRef MyG As MODgraphs.GraphSetting, ByRef MyI As MODprojectInfo.ProjectInformation, ByRef MyS As MOD_InclinoViewer.Saite, ByRef MyDate As Date, ByRef ScaleDX As Double, ByRef ResList As List(Of Integer), ByRef DS As MOD_DesignSectionClass.DesignSection)
             If MyS Is Nothing Then Return
             If tc.TopoContain.Items.Count = 0 Then Return
 

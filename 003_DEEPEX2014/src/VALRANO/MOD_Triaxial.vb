@@ -1,7 +1,7 @@
 Imports System.Xml
-Imports VALRANO.MOD_GeotechTest
+Imports DEEPEX2014.MOD_GeotechTest
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Module MOD_Triaxial
 
     ''' <summary>

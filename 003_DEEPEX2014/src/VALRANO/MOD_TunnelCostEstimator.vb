@@ -1,7 +1,7 @@
 Imports System.Xml
 
-Namespace VALRANO
-Module MOD_TunnelCostEstimator
+Namespace DEEPEX2014
+Public Module MOD_TunnelCostEstimator
     Public Class TunnelCostEstimator
 
         ''' <summary>

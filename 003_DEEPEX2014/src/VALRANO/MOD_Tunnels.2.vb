@@ -1,12 +1,12 @@
-Imports VALRANO.MODprojectSettings
-Imports VALRANO.MODsoils
+Imports DEEPEX2014.MODprojectSettings
+Imports DEEPEX2014.MODsoils
 Imports windowManagement.ProjectManagement
 Imports Newtonsoft
 Imports Newtonsoft.Json
-Imports VALRANO.MOD_SegmentalLining
-Imports VALRANO.MODDocSections
+Imports DEEPEX2014.MOD_SegmentalLining
+Imports DEEPEX2014.MODDocSections
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_Tunnels
 
     ''' <summary>

@@ -1,26 +1,8 @@
 Imports System.Xml
 Imports System.Math
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_Tunnels
     Partial Public Class TunnelInstanceStageProperties
-        Public MyN As Integer
-        Public IsActive As Boolean
-        Public hasPartialDeactivation As Boolean
-        Public hasActivateContraction As Boolean
-        Public InternalPressure As Double
-        Public SoilLossPercent As Double
-        Public PercentDeactivation As Double
-        Public ModelArea As Integer
-        Public HasUserSpecifiedPermeability As Boolean
-        Public Permeability As Double
-        Public HasUserDefinedConsolidationTime As Boolean
-        Public ConsolidationTime As Double
-        Public TreatAsPermeable As Boolean
-        Public DrawDownPercent As Double
-        Public StiffnessAdjustmentMode As Integer
-        Public UserStiffnessAdjust As Double
-        Public StiffnessJointsPercent As Double
-        Public Njoints As Integer
         Public Overloads Sub ReadXML(ByRef wl As Xml.XmlNodeList)
             For Each w As XmlNode In wl
                 Select Case w.LocalName

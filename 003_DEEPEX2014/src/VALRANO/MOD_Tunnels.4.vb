@@ -1,11 +1,11 @@
 Option Explicit On
 Imports System.Drawing.Drawing2D
-Imports VALRANO.ModMain
-Imports VALRANO.MODgraphs
-Imports VALRANO.Mod_Math
+Imports DEEPEX2014.ModMain
+Imports DEEPEX2014.MODgraphs
+Imports DEEPEX2014.Mod_Math
 Imports System.Math
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_Tunnels
     Partial Public Class PerimeterLine
         Public Sub SetCircular(ByRef r As Double, ByRef xo As Double, ByRef yo As Double, Optional nP As Integer = 60)

@@ -1,6 +1,6 @@
 Imports System.Xml
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_Tunnels
 
     'SECTIONS USED TO BUILD TUNNEL MODELS AND DEFINE EXTRACTION STAGES
@@ -548,7 +548,6 @@ Partial Module MOD_Tunnels
 
     Partial Public Class ExtractionPerimeter
         Public PER As New PerimeterLine3D
-        Public TAG As String
         Public StageProperties As New List(Of ItemStageProperties)
 
 

@@ -1,27 +1,16 @@
 Imports System.Math
-Imports VALRANO.ModMain
-Imports VALRANO.MOD_SegmentalLining
+Imports DEEPEX2014.ModMain
+Imports DEEPEX2014.MOD_SegmentalLining
 
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_Tunnels
 
     Partial Public Class TunnelSection
-        Public Tag As String
 
 
-        Public SHAPE_TYPE As Integer
-        Public r As Double
-        Public b As Double
-        Public H As Double
-        Public rH As Double
-        Public rV As Double
-        Public LiningId_final As Integer
-        Public LiningId_wall As Integer
-        Public GenericSection As genericTunnelSection
 
 
-        Public TunnelFiller As TunnelFillerSettings
 
 
 
@@ -224,12 +213,7 @@ Partial Module MOD_Tunnels
     End Class
 
     Partial Public Class TunnelInstance
-        Public Name As String
-        Public Tag As String
-        Public x As Double
-        Public z As Double
         Public Rinter As Double = 1
-        Public SectionTag As String
 
         Public StageParam As New List(Of TunnelInstanceStageProperties)
         Public ConsolidationParam As New List(Of TunnelInstanceStageProperties)
@@ -251,8 +235,6 @@ Partial Module MOD_Tunnels
 
         Public Rings As New List(Of TunnelRing2D)
         Public JointResults As New List(Of SegmentalJointResultHolder)
-        Public TBM_PROFILE_TAG As String
-        Public CalculateCrackWidths As Boolean
         Public GasketOffsets As New List(Of Double)
         Public GasketRelaxationPercent As Double = 50
 

@@ -1,21 +1,13 @@
 Option Strict Off
 Option Explicit On
 
-Imports VALRANO.ModMain
+Imports DEEPEX2014.ModMain
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_WaleBeams
     'This module defines properties and functions that define walers on many sheetpiles
     '-----------------------------------------------------------------------------------------
     Partial Class WaleSupport
-        Public Name As String 'name to appear for the Support
-        Public Type As Integer 'type =0 strings, =1 pressure bus =2 H-piles =3 Sheet Piles =4 General braces
-        Public L As Double 'support spacing
-        Public B As Double 'effective tributary width for pressure bus =2.5 to 5 ft 
-        Public Lv As Double 'effective length of the pressure bus to translate to 2 pts load
-        Public R As Double 'distance from wall to the steel support 
-        Public eccMin As Double 'eccentricity of 0.2 inches to define the moment at the beam even for concentric load
-        Public SectionIndex As Integer 'waler beam section in case support is a walebeam
         '-------------------------------------------------    
 
         Public Sub CalculateConcreteCap(ByRef MySP As Support, ByRef MyN As Integer, ByRef WS As WaleSection, ByRef MyResult As String, ByRef MyC As ConcreteCode, ByRef MC() As StructuralMaterial, ByRef MREB() As StructuralMaterial, ByRef MyI As ProjectInformation, ByRef FS_DL As Double, ByRef DS As DesignSection, ByVal tempDir As String, ByVal JobName As String)

@@ -1,8 +1,6 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_Wales3D
     Partial Class WaleSegment
-        Public MyWaler As WalerBeamResults
-        Public EndConnectionIsLoadedFromPreviousWaler As Boolean
 
         ' ''' <summary>
         ' ''' Solves wale for a floor with free ends

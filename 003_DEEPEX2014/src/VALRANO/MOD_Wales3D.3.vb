@@ -1,10 +1,10 @@
 Imports System.Data.OleDb
-Imports VALRANO.MOD_3D_Project
-Imports VALRANO.MOD_Functions
-Imports VALRANO.MOD_NodeClass
-Imports VALRANO.MOD_Struts3D
+Imports DEEPEX2014.MOD_3D_Project
+Imports DEEPEX2014.MOD_Functions
+Imports DEEPEX2014.MOD_NodeClass
+Imports DEEPEX2014.MOD_Struts3D
 
-Namespace VALRANO
+Namespace DEEPEX2014
 
 Partial Module MOD_Wales3D
 

@@ -1,7 +1,6 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_Wales3D
     Partial Public Class WaleSegment
-        Public HYDsegs As List(Of HYDwaleSEG)
 
         Public Sub PerformCapacityHYDwaleChecks(ByRef MyIndex As Integer, ByRef DS As DesignSection, ByRef WLS As HydraulicWale, ByRef MyN As Integer, ByRef P3 As Project3D_Deep, OptConsiderWalerEXT As Boolean)
             Dim i As Integer

@@ -1,9 +1,7 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_Wales3D
     Partial Public Class WaleSegment
 
-        Public StartWalerTag As String
-        Public EndWalerTag As String
 
 
         ''' <summary>

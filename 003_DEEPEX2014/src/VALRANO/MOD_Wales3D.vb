@@ -1,78 +1,33 @@
-Imports VALRANO.MOD_DeepExcavations_Module1
-Imports VALRANO.MOD_DeepExcavations_Module2
-Imports VALRANO.MOD_Perimeters3D
-Imports VALRANO.MOD_XSections3D
-Imports VALRANO.MOD_DXF_Input
+Imports DEEPEX2014.MOD_DeepExcavations_Module1
+Imports DEEPEX2014.MOD_DeepExcavations_Module2
+Imports DEEPEX2014.MOD_Perimeters3D
+Imports DEEPEX2014.MOD_XSections3D
+Imports DEEPEX2014.MOD_DXF_Input
 Imports DeepEx
-Imports VALRANO.MOD_2Dsections
-Imports VALRANO.MOD_3D_Project
-Imports VALRANO.MOD_Draw2DPlan
-Imports VALRANO.MOD_Message
-Imports VALRANO.MOD_NodeClass
-Imports VALRANO.mod_GW
-Imports VALRANO.MOD_UI_Waler_Editor
-Imports VALRANO.MOD_Walers
-Imports VALRANO.MOD_Waler_Modeler_Interaction
-Imports VALRANO.Mod_Walers_Numerical
-Imports VALRANO.MOD_Dispatcher
-Imports VALRANO.MOD_Message_Csharp
-Imports VALRANO.MOD_Messages
-Imports VALRANO.My.Resources
-Imports VALRANO.WindowsApplication1.MyResources
-Imports VALRANO.Mod_3DLines
-Imports VALRANO.Mod_Math
-Imports VALRANO.Mod_WalerHydrosys
+Imports DEEPEX2014.MOD_2Dsections
+Imports DEEPEX2014.MOD_3D_Project
+Imports DEEPEX2014.MOD_Draw2DPlan
+Imports DEEPEX2014.MOD_Message
+Imports DEEPEX2014.MOD_NodeClass
+Imports DEEPEX2014.mod_GW
+Imports DEEPEX2014.MOD_UI_Waler_Editor
+Imports DEEPEX2014.MOD_Walers
+Imports DEEPEX2014.MOD_Waler_Modeler_Interaction
+Imports DEEPEX2014.Mod_Walers_Numerical
+Imports DEEPEX2014.MOD_Dispatcher
+Imports DEEPEX2014.MOD_Message_Csharp
+Imports DEEPEX2014.MOD_Messages
+Imports DEEPEX2014.My.Resources
+Imports DEEPEX2014.WindowsApplication1.MyResources
+Imports DEEPEX2014.Mod_3DLines
+Imports DEEPEX2014.Mod_Math
+Imports DEEPEX2014.Mod_WalerHydrosys
 
 
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_Wales3D
     Partial Public Class WaleSegment
-        Public Name As String
-        Public WP_Index As Integer
-        Public SP_Index As Integer
-        Public WS_Index As Integer
-        Public WL_Index As Integer
-        Public WalerSectionType As Integer
-        Public IsCapBeam As Boolean
-        Public HYDcomponents As List(Of HYDwaleComponent)
-        Public UseWallSegment As Boolean
-        Public Z As Double
-        Public AutoZ As Boolean
-        Public StartPT As PerimeterPointInfo
-        Public EndPT As PerimeterPointInfo
-        Public RM1 As Integer
-        Public RV1 As Integer
-        Public RP1 As Integer
-        Public RM2 As Integer
-        Public RV2 As Integer
-        Public UserActive As Boolean
-        Public IsActive() As Boolean
-        Public StartWalerIndex As Integer
-        Public EndWalerIndex As Integer
-        Public UseLoadingPatters As Boolean
-        Public LoadingPatterns As List(Of WaleLoadingPattern)
-        Public VerticalSpacingOption As Integer
-        Public VerticalSpacingUser As Double
-        Public LpinOffsetStart As Double
-        Public LpinOffsetEnd As Double
-        Public MC_L As List(Of Double)
-        Public EndJointUseMainType As Boolean
-        Public FrictionReductionMode As Integer
-        Public deltaInterface As Double
-        Public LoadAnalysisMode As Integer
-        Public ConnectToBracingLine As Boolean
-        Public ConnectedBracingLineTag As String
-        Public X_START As NODE
-        Public X_END As NODE
-        Public Tag As String
-        Public UseCustomAngle As Boolean
-        Public CustomAngle As Double
-        Public ConnectionTypeToStartWaler As Integer
-        Public ConnectionTypeToEndWaler As Integer
-        Public StartFixPointType As Integer
-        Public EndFixPointType As Integer
-        Public OffsetFromWall As Double
 
         ''' <summary>
         ''' Reads one segment record starting at position n and leaves n just past the last field

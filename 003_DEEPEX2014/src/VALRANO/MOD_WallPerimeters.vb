@@ -1,19 +1,13 @@
 Imports System.Math
-Imports VALRANO.MOD_BracingLine3D
-Imports VALRANO.MOD_Perimeters3D
-Imports VALRANO.MOD_Struts3D.Strut3DD
-Imports VALRANO.MOD_Wales3D
+Imports DEEPEX2014.MOD_BracingLine3D
+Imports DEEPEX2014.MOD_Perimeters3D
+Imports DEEPEX2014.MOD_Struts3D.Strut3DD
+Imports DEEPEX2014.MOD_Wales3D
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_WallPerimeters
 
     Partial Public Class WallPerimeter
-        Public Name As String, Tag As String
-        Public SEGS As List(Of WallSegment)
-        Public UserActive As Boolean
-        Public IsActive() As Boolean
-        Public UsePerimeterOnly As Boolean
-        Public PER_Index As Integer
 
         ''' <summary>
         ''' Only the walers attached to the segments are removed, together with the struts and

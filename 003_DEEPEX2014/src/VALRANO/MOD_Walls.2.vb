@@ -3,7 +3,7 @@ Option Explicit On
 Imports Newtonsoft.Json
 
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_Walls
   Sub WallUnbracedLengths(MyN As Integer, ByRef MyW As WallResults, ByRef MyST As Stage, ByRef MySP As List(Of Support), ByRef LuX() As Double, ByRef Lb() As Double, ByRef LuY() As Double, ByRef LbBasic As Double, ByRef LbSubgrade As Double, ByRef Windex As Integer,
                           ByRef ELVX() As Double, ByRef POS() As Double, ByRef TYPE() As Integer, ByRef BCODE() As String, ByRef BETAX() As Double, ByRef BETAY() As Double, ByRef BETAT() As Double, ByRef tempECHO() As String, ByRef MyWsec As Wall, ByRef MyI As ProjectInformation)

@@ -1,23 +1,23 @@
-Imports VALRANO.MOD_SheetPileWalls
-Imports VALRANO.MOD_SheetPiles
-Imports VALRANO.MOD_ConcreteSections
-Imports VALRANO.MOD_Concrete
-Imports VALRANO.MOD_Walls
-Imports VALRANO.MODprojectInfo
-Imports VALRANO.MOD_DesignSectionClass
-Imports VALRANO.MOD_StageClass.MOD_SoilCodes
-Imports VALRANO.MOD_Anchors
-Imports VALRANO.MOD_SteelBeamCalculator
-Imports VALRANO.MOD_XmlResults
-Imports VALRANO.MOD_ModelOptimizer
-Imports VALRANO.MOD_3D_Project
-Imports VALRANO.MOD_StageClass
-Imports VALRANO.MOD_Loads
-Imports VALRANO.MOD_SteelBeams
-Imports VALRANO.MOD_SteelCodes
-Imports VALRANO.MOD_WallResults
+Imports DEEPEX2014.MOD_SheetPileWalls
+Imports DEEPEX2014.MOD_SheetPiles
+Imports DEEPEX2014.MOD_ConcreteSections
+Imports DEEPEX2014.MOD_Concrete
+Imports DEEPEX2014.MOD_Walls
+Imports DEEPEX2014.MODprojectInfo
+Imports DEEPEX2014.MOD_DesignSectionClass
+Imports DEEPEX2014.MOD_StageClass.MOD_SoilCodes
+Imports DEEPEX2014.MOD_Anchors
+Imports DEEPEX2014.MOD_SteelBeamCalculator
+Imports DEEPEX2014.MOD_XmlResults
+Imports DEEPEX2014.MOD_ModelOptimizer
+Imports DEEPEX2014.MOD_3D_Project
+Imports DEEPEX2014.MOD_StageClass
+Imports DEEPEX2014.MOD_Loads
+Imports DEEPEX2014.MOD_SteelBeams
+Imports DEEPEX2014.MOD_SteelCodes
+Imports DEEPEX2014.MOD_WallResults
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_Walls
 
 

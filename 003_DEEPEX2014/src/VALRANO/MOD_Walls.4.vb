@@ -5,7 +5,7 @@ Imports System.Text.Json
 Imports System.Net.Http
 Imports Networker
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_Walls
 
 

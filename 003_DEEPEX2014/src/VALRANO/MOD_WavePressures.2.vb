@@ -1,9 +1,9 @@
 Option Explicit On
 
-Imports VALRANO.MOD_General_Math
-Imports VALRANO.MOD_General_Geometry
+Imports DEEPEX2014.MOD_General_Math
+Imports DEEPEX2014.MOD_General_Geometry
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_WavePressures
     Partial Public Class WaveAnalysisSettings
 

@@ -1,6 +1,6 @@
 Imports System.Text.Json
 Imports Clipper2Lib
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_WavePressures
 
     Partial Public Class WaveAnalysisSettings

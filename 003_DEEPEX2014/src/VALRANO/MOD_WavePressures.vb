@@ -1,59 +1,24 @@
-Imports VALRANO.ModMain
+Imports DEEPEX2014.ModMain
 Imports System.Xml
 Imports System.IO
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_WavePressures
     Partial Public Class WaveAnalysisSettings
         ''' <summary>
         ''' Plain fields with no range checks. ReadXML only overwrites fields whose element is
         ''' present, so a reused object keeps its old values for anything a later file omits.
         ''' </summary>
-        Public DesignMethod As Integer
-        Public DesignMethod_Seaward As Integer
-        Public LowWaveBaseAssumeUplift As Boolean
-        Public LowWaveBaseUplift_UseLandwardValue As Boolean
 
-        Public BETA As Double
-        Public Hdesign As Double
-        Public Hdesign_Option As Integer
-        Public Hs As Double
-        Public Hsi As Double
 
         'Wave height inputs informed by TAW 1990 (adapted from figure 3.6)
-        Public H As Double
-        Public ho As Double
-        Public H1_3 As Double
-        Public H1_10 As Double
         'Wave height inputs informed by SPM 1984 (see Tables 3-2, 3-3, 3-4, 3-5 and Figure 3-19)
-        Public Hmo As Double 'significant wave height (avg of 1/3 of highest)
-        Public k As Integer 'a number value that is selected based on which wave height value was specified (Table 3-2)
 
         'calculated L informed be SPM pg.2-21 Eq-2-36
-        Public Duration As Double 'in hours
-        Public Tp As Double 'wave period
-        Public T1_3 As Double
-        Public Tavg As Double
-        Public Tloc As Double
 
         'Wave length informed by Nielsen 2009 (see pg.11-27 eq.11.8)
-        Public L As Double
-        Public WaveLengthMethod As Integer
 
-        Public Side As Integer '-1 is left,1 is right,-9999=unknown
-        Public WaveType As Integer '0=st. wave, 1=st. Standing Wave, 2=cnoidal wave, 9 everything else
-        Public WaveTypeLeft As Integer '0=st. wave, 1=st. Standing Wave, 2=cnoidal wave, 9 everything else
-        Public WaveTypeRight As Integer '0=st. wave, 1=st. Standing Wave, 2=cnoidal wave, 9 everything else
 
-        Public Goda_l1 As Double
-        Public Goda_l2 As Double
-        Public Goda_l3 As Double
-        Public BrokenTopOption As Integer 'a constant select for Goda 1978 for pressure i.e. midpoints option, full option, middle option
-        Public RubbleMoundReductions As Integer
-        Public UseLowWaveAdjustment As Boolean
-        Public lowWaveAdjust As Double
-        Public Cr As Double
-        Public EuroTopEquation As Integer
         'EuroTopEquation -2 fully plunging breaking wave (Goda 1973)
         'EuroTopEquation -1 breaking/plunging wave (Goda 1973)
         'EuroTopEquation 0, flat or composite slope 
@@ -62,30 +27,6 @@ Partial Module MOD_WavePressures
         'EuroTopEquation 3, Ec. 4.14 and Ec. 4.16 model 1.3% excessive
         'EuroTopEquation 4, Ec. 4.14
         'EuroTopEquation 5, Ec. 4.14
-        Public InfluenceOfForeshore As Integer 'influence of foreshore: 0=no adjustment, 1=deep, 2=transient, 3=shallow follows ASCE 7
-        Public Cp As Double
-        Public ASCE7_RISK_CATEGORY As Integer
-        Public isASCEbreakingWave As Boolean
-        Public Surface_Rough_Describe As Integer
-        Public WaveRunUpMethod As Integer
-        Public WaveRunUp_Rough_Equation As Integer
-        Public RoughnessCoefficientMethod As Integer
-        Public RoughnessUser As Double 'used by the CEM and van der Meer r-factors
-        Public WaveRunup_ImpactEquation As Integer
-        Public WaveRunup_MartinsMode As Integer
-        Public WaveRunup_MartinsMode_PulsatingPercent As Double
-        Public nPercentWaveRunup As Double
-        Public ArmorType As Integer 'used for overtopping
-        Public WaveTranmissionMethod As Integer 'the overtopping method
-        Public WaveFlowThroughMethod As Integer
-        Public WaveFlowThroughAdjustFactor As Double
-        Public WaveDamageAssesment As Integer
-        Public WaveDamageAcceptablePercent As Double 'used for armor units rip-rap or
-        Public WaveDamage_CPL_MODE As Integer 'used for Xbloc class armor units
-        Public WaveDamage_CPLuser As Double 'used for Xbloc class armor units
-        Public WaveDamage_CsUser As Double 'used for Xbloc class armor units
-        Public WaveRunDownEquation As Integer
-        Public WaveReflectionEquation As Integer
 
         'XML READ_WRITE read/write
         Public Sub ReadXML(ByRef x As XmlNodeList)

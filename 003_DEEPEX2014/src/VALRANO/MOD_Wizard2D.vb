@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Module MOD_Wizard2D
 
     ''' <summary>

@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Text
 Imports System.Xml
 Imports System.Xml.XPath
-Namespace VALRANO
+Namespace DEEPEX2014
 Module MOD_WriteReadNonHelicalPileSections
 #Region "nonhelicalsections"
 

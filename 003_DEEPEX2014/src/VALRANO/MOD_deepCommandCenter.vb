@@ -1,12 +1,12 @@
-Imports VALRANO.MODbase
-Imports VALRANO.MODgraphs
-Imports VALRANO.MODsoils
-Imports VALRANO.MOD_ConcreteSections
+Imports DEEPEX2014.MODbase
+Imports DEEPEX2014.MODgraphs
+Imports DEEPEX2014.MODsoils
+Imports DEEPEX2014.MOD_ConcreteSections
 Imports System.Drawing.Drawing2D
 
 Imports Elegant.Ui
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_DeepCommandCenter
 
     Partial Class DeepCommandCenters

@@ -3,7 +3,7 @@ Option Explicit On
 Imports System.Drawing.Drawing2D
 
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MODgraphs
 
     ''' <summary>

@@ -1,20 +1,18 @@
-Imports VALRANO.MOD_StageClass
-Imports VALRANO.MODprojectInfo
-Imports VALRANO.ModMain
+Imports DEEPEX2014.MOD_StageClass
+Imports DEEPEX2014.MODprojectInfo
+Imports DEEPEX2014.ModMain
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_ResultsFile
 Partial Public Class ResultsFile
 
 
 #Region ""
-    Public IsCalculated As Boolean
     ''' <summary>
     ''' When True, each wall block is wrapped in START/END lines and stage counts are labelled. When
     ''' False, a bare count line is written. ReadStageResultsDS reads by position in the False
     ''' layout.
     ''' </summary>
-    Public OptionWriteStartEnd As Boolean
     Public Overloads Sub ReadSlabSectionEnvelopes(
                               ByRef SL() As ConcreteSection,
                               ByRef nC As Integer, ByRef e As String, ByRef d As String,

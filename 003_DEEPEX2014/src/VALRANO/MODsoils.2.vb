@@ -7,48 +7,16 @@ Imports RENVEVO.Elastic
 Imports RENVEVO.BEAM_SECTIONS
 Imports RENVEVO.MOD_STLfiles
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MODsoils
 
     Partial Public Class Soil
-        Public Name As String
-        Public TAG As String
-        Public Description As String
-        Public SoilType As Integer
-        Public FR, FRu As Double
-        Public yAngle, c, Su, gt, gd As Double
-        Public Kx, Kz As Double
-        Public E, Eu, m, v, vur, Pref, Eoed, Cv, Ch, Cc, Cr As Double
-        Public e0, STD_Fr, STD_c, STD_Su, STD_E, STD_mE, STD_K, STD_Rur As Double
-        Public Bond As Double ' [kPa]
-        Public UseParatieResistance As Boolean
-        Public N60, D50, DR As Double
-        Public SVeff, SVtot As Double
-
-        Public PIindex As Double
-        Public FRcv, FRpeak As Double
-        Public OCR As Double
-        Public PL As Double
 
 
-        Public Ks_Nails As Double ' spring k for nails [kN/m2]
-        Public BondNails As Double ' [kPa]
-        Public qBearingULT As Double
+
 
         '----------------------------- ROCK PARAMETERS: GSI, Mi, sigci etc...
-        Public PYmodel As Integer
-        Public PercentFines As Double
-        Public WellGradedPercent As Double
-        Public RatioErock_Side As Double
 
-        Public RockQu, RQD As Double
-        Public Rock_JointsOpen As Boolean
-        Public RockQuality As Integer
-        Public RockType As Integer
-        Public RockJoint_Thickness, RockJoint_Spacing As Double
-        Public GSI, Dhb, sci, mi, m_HB, s_HB As Double
-        Public RockStrengthModel As Integer
-        Public RockExactType As Integer
         ''' <summary>
         ''' Returns False only when the command does not start with "set soil" (any case). Otherwise
         ''' it returns True, even when no pair matched or some keys were unrecognized.

@@ -1,34 +1,14 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MODsoils
     Partial Public Class Soil
-        Public UseInVariation As Boolean
-        Public Color As System.Drawing.Color
-        Public Model As Integer
-        Public IsDrained As Boolean
-        Public IsUndrained As Boolean
-        Public UnDrainedType As Integer
-        Public kReese As Double
-        Public e50 As Double
-        Public f As Double
-        Public nOCR As Double
-        Public rEur As Double
-        Public Coefv As Double
-        Public Coefh As Double
-        Public LLlimit As Double
-        Public PLlimit As Double
-        Public fClaySVEslope As Double
-        Public Go As Double
-        Public g70 As Double
         ''' <summary>
         ''' Each catalogue case stores its own number here, so after a matched preset it equals
         ''' MyKnownSoilType. SetSoilToOrganicClay does not change it.
         ''' </summary>
-        Public KnownSoilType As Integer
         ''' <summary>
         ''' No preset in this class sets it. GetAnisotropicFactorEllipse takes the ratio as an
         ''' argument rather than reading this field.
         ''' </summary>
-        Public AnisotropyRatio As Double
 
         ''' <summary>
         ''' Overwrites this layer with the preset chosen by MyKnownSoilType, scaled through the

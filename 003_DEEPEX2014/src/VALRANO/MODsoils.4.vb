@@ -1,16 +1,11 @@
-Imports VALRANO.MODlayers
+Imports DEEPEX2014.MODlayers
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MODsoils
     Partial Public Class Soil
-        Public FEMmodel As Integer ' index
 
-        Public AnisotropyModel As Integer
-        Public AnisotropyAngle As Double
 
-        Public AnistropyLayers As List(Of StrengthAnisotropyLayer)
 
-        Public TailingValues As MOD_TailingsSoilModels.TailingsParameters
         ''' <summary>
         ''' Changes c, Su and FR in place, so a second call on the same Soil applies the direction
         ''' factor again. Callers should work on a copy for each angle.

@@ -1,9 +1,9 @@
 Imports System.Collections.Generic
 Imports System.Drawing
 Imports System.Windows.Forms
-Imports VALRANO.ModMain
+Imports DEEPEX2014.ModMain
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MODsoils
     ' DEFINE SOME SOIL CONSTANTS GOES HERE
     '----------------------------------
@@ -42,7 +42,6 @@ Partial Module MODsoils
     Public Const Item_RockType_Quartzite As Integer = 7
     Public Const Item_RockType_Andesite As Integer = 8
     Public Const Item_RockType_Dolerite As Integer = 9
-    Public Const Item_RockType_Diabase As Integer = 10
     Public Const Item_RockType_Rhyolite As Integer = 11
     Public Const Item_RockType_Amphibole As Integer = 12
     Public Const Item_RockType_Gabbro As Integer = 13
@@ -52,12 +51,7 @@ Partial Module MODsoils
     Public Const Item_RockType_QuartzDiorite As Integer = 17
     Public Const Item_RockType_WoodbineShale As Integer = 18
     Public Const Item_RockType_Conglomerate As Integer = 19
-    Public Const Item_RockType_Breccia As Integer = 20
     Public Const Item_RockType_Dolomite As Integer = 21
-    Public Const Item_RockType_Chalk As Integer = 22
-    Public Const Item_RockType_Schist As Integer = 23
-    Public Const Item_RockType_Phyllite As Integer = 24
-    Public Const Item_RockType_Migmatite As Integer = 25
     Public Const Item_RockType_Basalt As Integer = 26
     Public Const Item_RockType_Dacite As Integer = 27
     Public Const Item_RockType_Tuff As Integer = 28
@@ -501,7 +495,6 @@ Partial Module MODsoils
     End Function
 
     Public KpTableIsBeingRead As Boolean = False
-    Public LineOfTextButteeKp() As String
 
     ''' <summary>
     ''' Restores the field-test inputs to the defaults ResetSoils uses, plus DR and D50. Strength,

@@ -1,8 +1,8 @@
-Imports VALRANO.MOD_BoringClass
-Imports VALRANO.MOD_RT_WALL
-Imports VALRANO.MOD_SoilCodes
-Imports VALRANO.MOD_Surcharges
-Namespace VALRANO
+Imports DEEPEX2014.MOD_BoringClass
+Imports DEEPEX2014.MOD_RT_WALL
+Imports DEEPEX2014.MOD_SoilCodes
+Imports DEEPEX2014.MOD_Surcharges
+Namespace DEEPEX2014
     Partial Module MODwater
         ''' <summary>
         ''' This was build for two walls

@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MODwater
 
 #Region "Water Balance"
@@ -458,7 +458,7 @@ Partial Module MODwater
         Dim ELW As Double
         Dim i As Integer
         ReturnGWTindex = 0
-        If DS.Staging(0).S(MyN).Water.Mode = ValraNo.WaterModeTypes.STEADYSTATEFLOWNET Then
+        If DS.Staging(0).S(MyN).Water.Mode = DEEPEX2014.WaterModeTypes.STEADYSTATEFLOWNET Then
         End If
         If DS.Staging(0).S(MyN).Water.UseCustomSurface = False Then
             Dim iMax As Integer = DS.GetNumberOfWalls

@@ -1,16 +1,16 @@
-Imports VALRANO.ModMain
-Imports VALRANO.MOD_DesignSectionClass
-Imports VALRANO.MODsoils
-Imports VALRANO.MOD_BoringClass
-Imports VALRANO.MODwater
-Imports VALRANO.MOD_StageClass
-Imports VALRANO.MODgraphs
-Imports VALRANO.MODprojectInfo
-Imports VALRANO.MOD_DeepCalculator
-Imports VALRANO.MOD_NewDrawingFunctions
+Imports DEEPEX2014.ModMain
+Imports DEEPEX2014.MOD_DesignSectionClass
+Imports DEEPEX2014.MODsoils
+Imports DEEPEX2014.MOD_BoringClass
+Imports DEEPEX2014.MODwater
+Imports DEEPEX2014.MOD_StageClass
+Imports DEEPEX2014.MODgraphs
+Imports DEEPEX2014.MODprojectInfo
+Imports DEEPEX2014.MOD_DeepCalculator
+Imports DEEPEX2014.MOD_NewDrawingFunctions
 
 
-Namespace VALRANO
+Namespace DEEPEX2014
     Partial Module ModBorings
 
         Partial Public Class SurfaceLine
@@ -19,19 +19,6 @@ Namespace VALRANO
             ''' A polyline of the section (PT) with its own property table; lookups read Property1
             ''' at index MyN.
             ''' </summary>
-            Public MyName As String
-            Public PT() As Dpoint
-            Public DetectPath As DetectionPath
-            Public UseAllStages As Boolean
-            Public Index As Integer
-            Public IndexST() As Integer
-            Public ParametersUsed As Integer
-            Public PropertyNames() As String
-            Public Property1() As Double
-            Public Property2() As Double
-            Public Property3() As Double
-            Public GeneralType As Integer
-            Public OCR As Double
 
             ''' <summary>
             ''' Rebuilds Btemp's layers at X. LayerLines(0) is the surface, and each later line

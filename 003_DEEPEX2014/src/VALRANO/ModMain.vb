@@ -3,7 +3,7 @@ Option Explicit On
 Imports VB = Microsoft.VisualBasic
 Imports System
 Imports Microsoft.VisualBasic.CompilerServices
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module ModMain
 
     ''' <summary>

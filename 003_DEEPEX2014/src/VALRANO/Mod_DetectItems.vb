@@ -1,6 +1,6 @@
-Imports VALRANO.mod_ParatieEnums
+Imports DEEPEX2014.mod_ParatieEnums
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Module MOD_DetectItems
     Public Function DetectPrescribedLoads(ByRef P As List(Of MOD_PrescribedConditions.PrescribedLoad), X As Double, Z As Double, ByRef MyInfo As MODprojectInfo.ProjectInformation) As Integer
         ' Returns the index of the first load that reports a hit, or -1. An exception ends the

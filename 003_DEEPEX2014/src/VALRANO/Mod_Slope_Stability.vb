@@ -1,15 +1,15 @@
-Imports VALRANO.MOD_3D_Project
-Imports VALRANO.MOD_BoringClass
-Imports VALRANO.MOD_DesignSectionClass
-Imports VALRANO.MOD_HelicalPileResults
-Imports VALRANO.MOD_NewDrawingFunctions
-Imports VALRANO.MOD_NodeClass
-Imports VALRANO.MOD_SoilCodes
-Imports VALRANO.ModBorings
-Imports VALRANO.MODgraphs
-Imports VALRANO.MODsoils
+Imports DEEPEX2014.MOD_3D_Project
+Imports DEEPEX2014.MOD_BoringClass
+Imports DEEPEX2014.MOD_DesignSectionClass
+Imports DEEPEX2014.MOD_HelicalPileResults
+Imports DEEPEX2014.MOD_NewDrawingFunctions
+Imports DEEPEX2014.MOD_NodeClass
+Imports DEEPEX2014.MOD_SoilCodes
+Imports DEEPEX2014.ModBorings
+Imports DEEPEX2014.MODgraphs
+Imports DEEPEX2014.MODsoils
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_SlopeStabl
 
 Partial Class SlidingSurface
@@ -686,23 +686,14 @@ Partial Class SlopeSlice
 
     Public DetectPath As DetectionPath
 
-    Public CosAn As Double
-    Public tanFR As Double
 
-    Public tBwall As Double
 
     Public Qu As Double
     Public m_hb As Double
     Public s_hb As Double
 
-    Public MP_Ri As Double
-    Public MP_Ti As Double
-    Public MP_PHi As Double
     Public MP_PSi As Double
-    Public SideL_DX() As Double
-    Public SideR_DX() As Double
 
-    Public Tside3D As Double
 
 
     ''' <summary>

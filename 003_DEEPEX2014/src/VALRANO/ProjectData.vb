@@ -1,5 +1,5 @@
 Imports System.Xml
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class ProjectData
     ''' <summary>
     ''' Set True only by a confirmed OK; the caller copies values back only then.

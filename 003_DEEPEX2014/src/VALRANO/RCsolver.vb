@@ -1,7 +1,7 @@
 Imports Elegant.Ui
 Imports RenveVo
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_RCsolver_Calculations
     Partial Public Class RCsolver
 
@@ -9,7 +9,6 @@ Partial Module MOD_RCsolver_Calculations
         ''' This is the index into MOD_Concrete.ConcreteCodes used when placing column shear
         ''' reinforcement.
         ''' </summary>
-        Public CurrentConcreteCode As Integer
 
 #Region "Columns Reinforcement"
 
@@ -17,10 +16,6 @@ Partial Module MOD_RCsolver_Calculations
         ''' These are the calculation-text buffers for the top and bottom sections. Each design
         ''' routine rebuilds them from the start.
         ''' </summary>
-        Public Calc_progress_S_Column_top As String
-        Public Calc_progress_S_Column_bot As String
-        Public Calc_progress_S_Column_Shear_Top As String
-        Public Calc_progress_S_Column_Shear_Bot As String
 
         ''' <summary>
         ''' This appends the provided longitudinal bars to the text and the report. It re-sets bars

@@ -11,7 +11,7 @@ Imports MathNet.Numerics.Integration.QuadratureRule
 Imports OpenTK.Input
 Imports System.IO.Compression
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module Reports
 
 #Region "Document"

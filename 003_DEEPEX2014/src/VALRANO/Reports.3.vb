@@ -3,18 +3,14 @@ Imports System.Math
 Imports System.Collections.Generic
 Imports DevExpress.XtraPrinting
 Imports DevExpress.XtraReports.UI
-Imports VALRANO
+Imports DEEPEX2014
 Imports GeometryLibNet
 Imports GeometryLibNet.MODcommonCalculations
 Imports TopoMarkMapProjections
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module Reports
     Partial Public Class SubReport
-        Public Const SECTION_TITLE_LEFT As Integer = 24
-        Public Const SECTION_TEXT_HEIGHT As Integer = 14
-        Public Shared SECTION_TITLE_FONT As System.Drawing.Font
-        Public Shared SECTION_TEXT_FONT As System.Drawing.Font
 
         ''' <summary>
         ''' Builds one subreport per strut used in any design section. Returns Nothing when no used

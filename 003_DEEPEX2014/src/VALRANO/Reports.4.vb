@@ -13,7 +13,7 @@ Imports DevExpress.XtraReports
 Imports System.Math
 Imports DeepEx.Logging
 Imports System.Text.Json
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module Reports
 
 
@@ -22,7 +22,6 @@ Partial Module Reports
         ''' <summary>
         ''' Horizontal pixel amount used in the high-res layout to pull graph B left.
         ''' </summary>
-        Public Const SECTION_TITLE_HEIGHT As Integer = 20
 
         Public Shared Function InsertInclinometerElevationGraph_LOWRES(ByVal myI As Inclino, ByRef Type As Int32, ByRef MyIndex As Int32, ByRef DrawDate As Date, ByRef MyS As Saite) As DevExpress.XtraReports.UI.XtraReport
 

@@ -5,9 +5,9 @@ Imports DevExpress.XtraPrinting
 Imports DevExpress.XtraReports.UI
 Imports System.Runtime.InteropServices
 Imports System.Windows.Forms.VisualStyles.VisualStyleElement
-Imports VALRANO.MOD_3D_Project
+Imports DEEPEX2014.MOD_3D_Project
 Imports TopoMarkMapProjections
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module Reports
     Partial Public Class ReportContent
         ''' <summary>
@@ -15,11 +15,6 @@ Partial Module Reports
         ''' be assigned before loadFile runs; otherwise the call throws inside the Try and nothing
         ''' is loaded.
         ''' </summary>
-        Public Shared files As Dictionary(Of String, Dictionary(Of String, String))
-        Public Shared fileDir As String
-        Public Shared enableVariableReplacement As Boolean
-        Public Shared defaultDesignSectionIndex As Integer
-        Public Shared defaultStageIndex As Integer
 
         Private Shared Sub loadFile(ByRef fileName As String)
             ' fileDir is joined without a separator, so it must end with a path separator.
@@ -392,8 +387,6 @@ Partial Module Reports
         Dim report As XtraReport = Nothing
         Dim band As ReportHeaderBand = Nothing
         Dim keepTogether As XRPanel = Nothing
-        Dim position As Integer
-        Dim autoAdvance As Boolean
 
         Private Shared defaultFont As New Font("Times New Roman", 10, System.Drawing.FontStyle.Regular)
 

@@ -7,7 +7,7 @@ Imports Resources
 Imports QuayObjectsUtilities
 
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module Reports
 
     Public TemplateWidth As Integer = 700
@@ -23,7 +23,6 @@ Partial Module Reports
     Public useInfoRectInSketches As Boolean = True
     Public useInfoRectInGraphs As Boolean = True
     Public logoImage As New Bitmap(New FRM_Reports().imgReportLogo.Image)
-    Private OptUseBasicInfo As Boolean
     Private initialized As Boolean = False
 
     Public Function lstr(ByRef id As String) As String

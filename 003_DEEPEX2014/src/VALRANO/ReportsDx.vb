@@ -4,13 +4,12 @@ Imports DevExpress.XtraReports.UI
 Imports DevExpress.XtraPrinting.Drawing
 Imports System.Drawing.Printing
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module Reports
     Partial Class SubReport
         ''' <summary>
         ''' Font for table titles
         ''' </summary>
-        Public Shared TABLE_TITLE_FONT As System.Drawing.Font
 
 
 #Region "SINGLE DESIGN STAGES"

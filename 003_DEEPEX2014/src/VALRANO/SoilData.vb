@@ -2,7 +2,7 @@ Imports System.Math
 Imports Microsoft.VisualBasic.FileIO
 Imports MathNet.Numerics.Interpolation
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public Class SoilData
     Inherits System.Windows.Forms.Form
 

@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public NotInheritable Class SplashScreenQuayWalls
     Dim MyImg As Integer = 0
 

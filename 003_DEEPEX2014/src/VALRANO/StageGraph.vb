@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class StageGraph
     Public print As Boolean
     Public title As String

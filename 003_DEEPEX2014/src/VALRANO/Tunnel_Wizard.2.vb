@@ -1,12 +1,9 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public Class Tunnel_Wizard
 
     Inherits System.Windows.Forms.Form
 
 
-    Friend WithEvents CHK_useRockbolts As System.Windows.Forms.CheckBox
-    Friend WithEvents xc As System.Windows.Forms.DataGridViewTextBoxColumn
-    Friend WithEvents yc As System.Windows.Forms.DataGridViewTextBoxColumn
 
 
 #Region "SEMsectionRegion"

@@ -1,62 +1,15 @@
 Imports System.Windows.Forms.VisualStyles.VisualStyleElement
-Imports VALRANO.MOD_Tunnels
-Imports VALRANO.MOD_SegmentalLining
-Imports VALRANO.MOD_DesignSectionClass
-Imports VALRANO.MOD_3D_Project
+Imports DEEPEX2014.MOD_Tunnels
+Imports DEEPEX2014.MOD_SegmentalLining
+Imports DEEPEX2014.MOD_DesignSectionClass
+Imports DEEPEX2014.MOD_3D_Project
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Public Class Tunnel_Wizard
     Inherits System.Windows.Forms.Form
 
-    Dim DSref As DesignSection
-    Public returnTunnelInstanceModel As Boolean
 
-    Friend tunnelinstanceref As TunnelInstance
-    Dim valTD As TunnelSegmentSectionHolder
 
-    Friend WithEvents CBX_tunnelType As System.Windows.Forms.ComboBox
-    Friend WithEvents TXT_TBM_radius As System.Windows.Forms.TextBox
-    Friend WithEvents CBX_TBM_finallining As System.Windows.Forms.ComboBox
-    Friend WithEvents CBX_TBM_startingstage As System.Windows.Forms.ComboBox
-    Friend WithEvents CBX_TBM_constructionMethod As System.Windows.Forms.ComboBox
-    Friend WithEvents TXT_TBM1_totalsoilloss As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_pgrout As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_stage2soilloss As System.Windows.Forms.TextBox
-    Friend WithEvents CBX_TBM_TBMlining As System.Windows.Forms.ComboBox
-    Friend WithEvents TXT_tbm_zc As System.Windows.Forms.TextBox
-    Friend WithEvents txt_tbm_xc As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_SEM_zo As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_SEM_xo As System.Windows.Forms.TextBox
-    Friend WithEvents CBX_SEM_constructiontype As System.Windows.Forms.ComboBox
-    Friend WithEvents CBX_SEM_startingstage As System.Windows.Forms.ComboBox
-    Friend WithEvents TAB_SEM_shape As System.Windows.Forms.TabControl
-    Friend WithEvents TAB_SEM_constructiontype As System.Windows.Forms.TabControl
-    Friend WithEvents CBX_SEM_shape As System.Windows.Forms.ComboBox
-    Friend WithEvents CBX_HDD_pipesection As System.Windows.Forms.ComboBox
-    Friend WithEvents CBX_SEM_SH_ExcSteps As System.Windows.Forms.ComboBox
-    Friend WithEvents CBX_SEM_rockboltsection As System.Windows.Forms.ComboBox
-    Friend WithEvents TXT_SEM_rockboltDepth As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_SEM_HS_Hb As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_SEM_HS_Wb As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_SEM_HS_H As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_SEM_HS_W As System.Windows.Forms.TextBox
-    Friend WithEvents TAB_SEM_excsteps As System.Windows.Forms.TabControl
-    Friend WithEvents TXT_SEM_Seq_s_k1 As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_SEM_Seq_s_h1 As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_SEM_Seq_d_k2 As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_SEM_Seq_d_h2 As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_SEM_Seq_d_k1 As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_SEM_Seq_d_h1 As System.Windows.Forms.TextBox
-    Friend WithEvents CBX_SEM_liningsection As System.Windows.Forms.ComboBox
-    Friend WithEvents TXT_SEM_partialDeact As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_SEM_HS_Kb As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_SEM_HS_Ki As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_SEM_Nrb As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_SEM_Lrb As System.Windows.Forms.TextBox
-    Friend WithEvents TXT_SEM_Srb As System.Windows.Forms.TextBox
-    Friend WithEvents CHK_Fire As System.Windows.Forms.CheckBox
-    Friend WithEvents CHK_TRAIN_COLLISION As System.Windows.Forms.CheckBox
-    Friend WithEvents CBX_TRAIN As System.Windows.Forms.ComboBox
 
 #Region "SEM menu"
 

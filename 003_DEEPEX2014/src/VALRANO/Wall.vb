@@ -1,241 +1,161 @@
-Imports VALRANO.MOD_XML
-Imports VALRANO.MOD_SoilMaterial
-Imports VALRANO.MOD_Walls
-Imports VALRANO.MOD_SheetPiles
-Imports VALRANO.MOD_SteelBeams
-Imports VALRANO.ModMain
-Imports VALRANO.MOD_CriticalZones_v2
-Imports VALRANO.MOD_ConcreteSections
+Imports DEEPEX2014.MOD_XML
+Imports DEEPEX2014.MOD_SoilMaterial
+Imports DEEPEX2014.MOD_Walls
+Imports DEEPEX2014.MOD_SheetPiles
+Imports DEEPEX2014.MOD_SteelBeams
+Imports DEEPEX2014.ModMain
+Imports DEEPEX2014.MOD_CriticalZones_v2
+Imports DEEPEX2014.MOD_ConcreteSections
 Imports System.Xml
-Imports VALRANO.MOD_Lagging
-Imports VALRANO.MOD_FlexuralPileSections
-Imports VALRANO.MOD_BoxSheetPiles
-Imports VALRANO.MOD_VinylSheetPiles
-Imports VALRANO.MOD_Timber_Materials
-Imports VALRANO.MOD_GFRP_Material
-Imports VALRANO.MOD_CorrugatedSheeting
+Imports DEEPEX2014.MOD_Lagging
+Imports DEEPEX2014.MOD_FlexuralPileSections
+Imports DEEPEX2014.MOD_BoxSheetPiles
+Imports DEEPEX2014.MOD_VinylSheetPiles
+Imports DEEPEX2014.MOD_Timber_Materials
+Imports DEEPEX2014.MOD_GFRP_Material
+Imports DEEPEX2014.MOD_CorrugatedSheeting
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Partial Module MOD_Walls
 
     Partial Public Class Wall
-        Public Name As String
-        Public Tag As String
-        Public ID As Integer
 
         'Determine type of wall (sheet pile, soldier pile, slurry etc.)
-        Public WallType As Integer
 
-        Public WallTypeClassIndex As Integer 'can be 1,2,3 to differentiate between sheet pile wall types. 0..used for all other wall types
 
         'In case the wall is a pipe pile based wall, this shows the type of pipe used
-        Public PileType As Integer
 
         'If true, pipe or H pile used as soldier piles
-        Public PipeIsCustom As Boolean
 
-        Public PlainConcreteCodeMode As Integer
 
         'Defines the spacing between pile rows
-        Public Lb As Double
 
         'Pile diameter
-        Public W As Double
 
         'Defines the spacing between consecutive piles
-        Public S As Double
 
         'If true, then pipes are reinforced
-        Public UseReinforcement As Boolean
 
         'Defines the section of sheet pile wall
-        Public Sheet As SheetPile
 
         'Steel beam section for Soldier pile and slurry wall
-        Public Beam As SteelBeam
 
         'Defines if a steel hollow beam is used
-        Public UseDoubleChannel As Boolean
 
         'Defines the offset of the I section when coupled channels are used to form the equivalent I section
-        Public ChannelOffset As Double
 
         'Defines the cross section of the concrete diaphragm
-        Public Diaphragm() As ConcreteSection
 
         'If true, a multiple slab section will be used
-        Public UseMultipleSlabs As Boolean
 
         'Defines the layout of multiple slabs
-        Public Lslabsection() As Double
 
         'Defines the concrete class of the concrete wall
-        Public Fc As Double
-        Public Econc As Double
-        Public FyRebar As Double
 
         'Defines the steel properties of the steel wall / pile
-        Public Esteel As Double
-        Public FySteel As Double
 
         'Defines the concrete class of the plain concrete filler material
-        Public FcTP As Double
 
         'If true, then TP is used
-        Public UsePlainConcrete As Boolean
 
         'Defines the specific weight of reinforces concrete & steel
-        Public gConc, gSteel As Double
 
         'Defines the material index of the reinforced concrete material
-        Public ConcMatIndex As Integer
 
         'Defines the material index of the steel material
-        Public ConcSteelIndex As Integer 'used whenever steel is inside the concrete section
 
-        Public SteelMatIndex As Integer
-        Public UnreinforcedConcMatIndex As Integer
-        Public TimberMatIndex As Integer
-        Public GFRPmatIndex As Integer
 
         'Defines if GFRP material is used for diaphragms
-        Public UseGFRP As Boolean
 
         'Vertical spacing of props
-        Public vP As Double
 
         'Passive side in contact with empty space (H or A<1)
-        Public Spass As Double
 
         'Active side in contact with soil
-        Public Sact As Double
 
         'Empty space on water side (when water side in contact with soil)
-        Public Swater As Double
 
         'Defines custom numbers for the wall
-        Public UserBeams() As UserBeam
 
         'If true, the program ignores clay material when estimating MD
-        Public SP_ClaysIgnore As Boolean
 
         'Xm multiplier for the full static water load on active side of an individual wall
-        Public SP_ClaysM As Double
 
         'If true, concrete is to be used instead of mortar
-        Public FillWConcrete As Boolean
 
         'Defines pipe wall thickness reduction to account for tolerances
         'e.g. t_effective = t_nominal - ThreadReduce
-        Public ThreadReduce As Double
 
         'If true, then threaded piles are considered
-        Public UsePipeThread As Boolean
 
         'Defines the type of lagging
         'Lag type = 0 no lagging
         'Lag type = 1 timber lagging
-        Public LagType As Integer
 
         'Defines the position of the lagging
         '0 .. active side
         '1 .. passive side
-        Public LagPosition As Integer
 
         'Defines the index of timber/conc material
-        Public LagIndex_Conc As Integer
-        Public LagIndex_Timber As Integer
 
         'Defines the ratio Eeffective / Ecnominal for the reinforced concrete pile/wall section
-        Public ConcreteEffectI As Double
 
         'Defines if the concrete cap is also used in the analysis for steel pipes and the moment resisted by the full section
-        Public PipesIncludeConcreteCap As Boolean
 
         'Defines the unbraced length of pipe or plain concrete pile to avoid failure of section due to buckling
-        Public LxUnbraced_Subgrade As Double
 
         'Defines if there is offset between the pile and the wall system of any type
-        Public UsePileOffset As Boolean
 
         'Defines the offset from the line of the piles
-        Public PileOffset As Double
 
         'If true, then the pile is assumed to behave as rigid in compare to other piles
-        Public PileOffsetRigidBehavior As Boolean
 
         'Defines the stiffness factor (User defined) of the pile offset
         'Used to compensate for higher stiffness of the offset pile
-        Public PileOffsetStiffnessFactor As Double
 
         'If true, then sheet pile is used as cover to other pile section
-        Public UseCover As Boolean
 
         'Defines a combined sheet pile section (both sheet pile + main)
-        Public CombinedSheet As SheetPile
 
         'This defines specific properties for the combined sheet pile section
-        Public CombinedSheetData As CombinedSheetPileAdditionalData
 
         'Defines analysis settings for lagging (if any)
-        Public Lag_Settings As LaggingAnalysisSettings
 
         'If true, an empty pile is used as reinforcement
-        Public Secant_EmptyPile_Different As Boolean
 
         'Defines the size of an empty pile to be inserted when secant piles are used
-        Public Secant_EmptyPile_Size As Double
 
         'If true, then multiple empty piles are used
-        Public Secant_MultipleEmptyPiles As Boolean
 
         'Number of empty piles to be added to the rebar section when secant piles are used
         'and Secant_EmptyPile_Different = True
-        Public Secant_NemptyPiles As Integer
 
         'Defines the wall thickness of a lag steel pipe
-        Public Lag_SteelT As Double
 
         'Defines the Fy of the pipe material of the lag
-        Public Lag_SteelFy As Double
 
         'Defines a box sheet pile section
-        Public MyBoxSheet As BoxSheetPile
 
         'Defines if a reinforced secondary pile is used as troch connection
-        Public HasReinforcedSecondaryPile As Boolean
 
         'Defines the data for a secondary weak pile used as trough connection
-        Public SecondaryPile As ConcreteSection
 
         'Defines a Vinyl sheet pile material
-        Public MyVinylSheet As VinylSheetPile
 
         'Defines the cross section of the corrugated sheet
-        Public CorrugatedSheet As CorrugatedSheeting
 
         'Defines the coefficient of permeability of the wall
-        Public Permeability As Double
 
         'Defines the mode of adoption for 3D FEM analysis
-        Public FEM3DMODE As Integer
 
         'Defines the FEM3D for custom devices
-        Public USERPLATE As Plate3Dproperties
 
-        Public FEM3D_RATIOI2 As Double
-        Public FEM3D_RATIOI12 As Double
-        Public FEM3D_RATIOA13 As Double
-        Public FEM3D_RATIOA23 As Double
 
         'Defines if the reinforcement is to be included in the calculation of rigidity of the wall section
-        Public IncludeReinforcementEI As Boolean
 
         'Defines if the soldier pile is drilled in the soil (grouted) (e.g. caissons)
-        Public SoldierPileIsDrilled As Boolean
 
         'If true, then a filler pile is used
-        Public HasFillerPile As Boolean
 
         ''' <summary>
         ''' Runs the per-wall check on every element of the array. The array and each element must

@@ -2,7 +2,7 @@ Option Explicit On
 
 Imports System.Collections.Generic
 
-Namespace VALRANO
+Namespace DEEPEX2014
     ''' <summary>
     ''' The basic mesh element
     ''' </summary>

@@ -1,8 +1,8 @@
-Imports VALRANO.ModMain
-Imports VALRANO.MOD_Tunnels
+Imports DEEPEX2014.ModMain
+Imports DEEPEX2014.MOD_Tunnels
 
-Namespace VALRANO
-    Friend Class controlSegment
+Namespace DEEPEX2014
+    Public Class controlSegment
         Public actualsegment As MeshPolySegment
         Public linings As List(Of segmentLining)
         Public AreasBelonging As List(Of Integer)

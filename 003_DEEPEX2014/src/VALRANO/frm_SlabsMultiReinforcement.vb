@@ -1,6 +1,6 @@
 Imports MathNet.Numerics
 
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class FRM_SlabsMultiReinforcement
     Private SL As New ConcreteSection(Nothing)
     Dim GetVals As Boolean = False

@@ -2,8 +2,8 @@ Imports System.Xml.Serialization
 Imports netDxf
 Imports Elegant.Ui
 
-Namespace VALRANO
-    Class genericTunnelSection
+Namespace DEEPEX2014
+    Public Class genericTunnelSection
         Public GroupSegments As Boolean = True
         Public SectionIsGenerated As Boolean = False
         Public ExPolUser As New UserPolyline

@@ -1,5 +1,5 @@
-Imports VALRANO
-Namespace VALRANO
+Imports DEEPEX2014
+Namespace DEEPEX2014
 ''' <summary>
 ''' Draws section sketches into an off-screen buffer. Model coordinates map to pixels with the
 ''' origin at the canvas centre and y pointing up: pixelX = Midwidth + scale*x and pixelY =

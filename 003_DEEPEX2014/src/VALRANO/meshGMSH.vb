@@ -1,5 +1,5 @@
 Imports System.IO
-Namespace VALRANO
+Namespace DEEPEX2014
 Public Class meshGMSH
 
     Dim meshDsoil As Double

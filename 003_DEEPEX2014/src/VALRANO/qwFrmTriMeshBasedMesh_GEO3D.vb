@@ -1,4 +1,4 @@
-Namespace VALRANO
+Namespace DEEPEX2014
 
 Public Class TriangleMeshGEO3D
     Public Triangles As New List(Of surfaceTriangle)

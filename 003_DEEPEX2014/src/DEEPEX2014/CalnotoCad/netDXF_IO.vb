@@ -24,7 +24,7 @@ Friend Class netDXF_IO
     Private dimStyleAng As Tables.DimensionStyle
 #End Region
 #Region "read from dxf basic"
-    Public Function readLayer(ByVal inlayer As Layer) As sLayerClass
+    Public Function readLayer(ByVal inlayer As Tables.Layer) As sLayerClass
         Dim out As New sLayerClass
         ' Val turns a non-numeric colour name into 0. Abs keeps the stored number non-negative.
         out.acadColor = Math.Abs(Val(inlayer.Color.ToString))
@@ -727,21 +727,21 @@ Friend Class netDXF_IO
         ' loops below, because entityToNetDxfEntity reads them when it builds each dimension.
         If pr.entities.linearDimensions.Count > 0 Or pr.entities.angularDimensions.Count > 0 Then 'setup styles
             dimStyle = New Tables.DimensionStyle("XdimStyle") With {
-            .DIMBLK = Entities.DimensionArrowhead.Closed,
+            .DIMBLK = netDxf.Entities.DimensionArrowhead.Closed,
             .DIMADEC = 2,
             .DIMSE1 = False,
             .DIMSE2 = False,
             .DIMTXT = baseTxtHt
             }
             dimStyleNoExt = New Tables.DimensionStyle("XdimStyleNoExt") With {
-            .DIMBLK = Entities.DimensionArrowhead.Closed,
+            .DIMBLK = netDxf.Entities.DimensionArrowhead.Closed,
             .DIMADEC = 2,
             .DIMSE1 = True,
             .DIMSE2 = True,
             .DIMTXT = baseTxtHt
             }
             dimStyleAng = New Tables.DimensionStyle("XdimStyle") With {
-            .DIMBLK = Entities.DimensionArrowhead.Closed,
+            .DIMBLK = netDxf.Entities.DimensionArrowhead.Closed,
             .DIMADEC = 2,
             .DIMSE1 = False,
             .DIMSE2 = False,
@@ -867,63 +867,63 @@ Friend Class netDXF_IO
 
             End If
 
-            Dim pointName As New Entities.AttributeDefinition("name") With {
+            Dim pointName As New netDxf.Entities.AttributeDefinition("name") With {
                 .Position = New Vector3(baseHt / 2, baseHt * 0.2, 0),
                 .Height = baseHt,
                 .Prompt = "Onoma shmeiou",
-                .Layer = New Layer("ONOM_SHM")
+                .Layer = New Tables.Layer("ONOM_SHM")
                 }
-            Dim pointElev As New Entities.AttributeDefinition("ht") With {
+            Dim pointElev As New netDxf.Entities.AttributeDefinition("ht") With {
                 .Position = New Vector3(baseHt / 2, ptAdjust1 * baseHt, 0),
                 .Height = baseHt * 0.7,
                 .Prompt = "Ypsometro shmeiou",
-                .Layer = New Layer("HT")
+                .Layer = New Tables.Layer("HT")
                 }
-            Dim pointCode As New Entities.AttributeDefinition("pcode") With {
+            Dim pointCode As New netDxf.Entities.AttributeDefinition("pcode") With {
                 .Position = New Vector3(baseHt / 2, ptAdjust2 * baseHt, 0),
                 .Height = baseHt * 0.7,
                 .Prompt = "Pcode",
-                .Layer = New Layer("P_CODE")
+                .Layer = New Tables.Layer("P_CODE")
                 }
-            Dim pointNameAttr As New Entities.Attribute(pointName)
-            Dim pointElevAttr As New Entities.Attribute(pointElev)
-            Dim pointCodeAttr As New Entities.Attribute(pointCode)
+            Dim pointNameAttr As New netDxf.Entities.Attribute(pointName)
+            Dim pointElevAttr As New netDxf.Entities.Attribute(pointElev)
+            Dim pointCodeAttr As New netDxf.Entities.Attribute(pointCode)
 
             Dim pointBlock As New Blocks.Block("point")
             pointBlock.AttributeDefinitions.Add(pointName)
             pointBlock.AttributeDefinitions.Add(pointElev)
             pointBlock.AttributeDefinitions.Add(pointCode)
-            Dim pOrigin As New Entities.Point(0.0, 0.0, 0.0)
+            Dim pOrigin As New netDxf.Entities.Point(0.0, 0.0, 0.0)
             pointBlock.Entities.Add(pOrigin)
             ' "_name" is the default value of the name attribute before any point sets it.
             pointBlock.AttributeDefinitions("name").Value = "_name"
             dxfOut.Blocks.Add(pointBlock)
             'creating station block
-            Dim stationLayer As New Layer("STASEIS")
+            Dim stationLayer As New Tables.Layer("STASEIS")
 
             ' Unlike the point block, station labels use fixed rows, and all of their parts go on
             ' STASEIS.
-            Dim pointName_st As New Entities.AttributeDefinition("name") With {
+            Dim pointName_st As New netDxf.Entities.AttributeDefinition("name") With {
                 .Position = New Vector3(baseHt / 2, baseHt * 0.2, 0),
                 .Height = baseHt,
                 .Prompt = "Onoma shmeiou",
                 .Layer = stationLayer
                 }
-            Dim pointElev_st As New Entities.AttributeDefinition("ht") With {
+            Dim pointElev_st As New netDxf.Entities.AttributeDefinition("ht") With {
                 .Position = New Vector3(baseHt / 2, -1.1 * baseHt, 0),
                 .Height = baseHt * 0.7,
                 .Prompt = "Ypsometro shmeiou",
                 .Layer = stationLayer
                 }
-            Dim pointCode_st As New Entities.AttributeDefinition("pcode") With {
+            Dim pointCode_st As New netDxf.Entities.AttributeDefinition("pcode") With {
                 .Position = New Vector3(baseHt / 2, -2.2 * baseHt, 0),
                 .Height = baseHt * 0.7,
                 .Prompt = "Pcode",
                 .Layer = stationLayer
                 }
-            Dim pointNameAttr_st As New Entities.Attribute(pointName_st)
-            Dim pointElevAttr_st As New Entities.Attribute(pointElev_st)
-            Dim pointCodeAttr_st As New Entities.Attribute(pointCode_st)
+            Dim pointNameAttr_st As New netDxf.Entities.Attribute(pointName_st)
+            Dim pointElevAttr_st As New netDxf.Entities.Attribute(pointElev_st)
+            Dim pointCodeAttr_st As New netDxf.Entities.Attribute(pointCode_st)
 
             Dim stationBlock As New Blocks.Block("station")
             stationBlock.AttributeDefinitions.Add(pointName_st)
@@ -933,11 +933,11 @@ Friend Class netDXF_IO
             ' origin and ending at five text heights.
             Dim p1 As New Vector2(baseHt / 2, 0)
             Dim p2 As New Vector2(baseHt * 5, 0)
-            Dim stationLine As New Entities.Line(p1, p2)
+            Dim stationLine As New netDxf.Entities.Line(p1, p2)
             stationLine.Layer = stationLayer
             stationBlock.Entities.Add(stationLine)
 
-            Dim pOrigin_st As New Entities.Point(0.0, 0.0, 0.0)
+            Dim pOrigin_st As New netDxf.Entities.Point(0.0, 0.0, 0.0)
             pOrigin_st.Layer = stationLayer
             stationBlock.Entities.Add(pOrigin_st)
             stationBlock.AttributeDefinitions("name").Value = "_name"
@@ -966,8 +966,8 @@ Friend Class netDXF_IO
                     ' A Nothing pcode leaves the code label empty.
                     If Not IsNothing(i.pcode) And drawPcode Then stationBlock.AttributeDefinitions("pcode").Value = i.pcode
 
-                    Dim pt As New Entities.Insert(stationBlock, New Vector3(i.position.x, i.position.y, outZ))
-                    pt.Layer = New Layer("STASEIS")
+                    Dim pt As New netDxf.Entities.Insert(stationBlock, New Vector3(i.position.x, i.position.y, outZ))
+                    pt.Layer = New Tables.Layer("STASEIS")
                     dxfOut.AddEntity(pt)
                 Else
                     pointBlock.AttributeDefinitions("name").Value = i.name
@@ -976,8 +976,8 @@ Friend Class netDXF_IO
                     If i.position.z <> 0.0 And drawPtHt Then pointBlock.AttributeDefinitions("ht").Value = String.Format("{0:0.000}", i.position.z)
                     If Not IsNothing(i.pcode) And drawPcode Then pointBlock.AttributeDefinitions("pcode").Value = i.pcode
 
-                    Dim pt As New Entities.Insert(pointBlock, New Vector3(i.position.x, i.position.y, outZ))
-                    pt.Layer = New Layer("SHMEIA")
+                    Dim pt As New netDxf.Entities.Insert(pointBlock, New Vector3(i.position.x, i.position.y, outZ))
+                    pt.Layer = New Tables.Layer("SHMEIA")
                     dxfOut.AddEntity(pt)
                 End If
 

@@ -1,0 +1,4 @@
+Namespace DEEPEX2014
+Public Class ParentSection
+End Class
+End Namespace

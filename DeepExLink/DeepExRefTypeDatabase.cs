@@ -1,0 +1,58 @@
+using System.Collections.Generic;
+using System.Linq;
+
+namespace DeepExLink
+{
+    /// <summary>
+    /// The project's shared definitions that entities refer to by tag: wall templates and
+    /// sections, beam, hydraulic and wale sections, surfaces and nodes.
+    /// </summary>
+    public class DeepExRefTypeDatabase
+    {
+        public List<WallTemplateDx> WallTemplateList { get; set; } = new List<WallTemplateDx>();
+        public List<WallSectionDx> WallSectionList { get; set; } = new List<WallSectionDx>();
+        public List<BeamSectionDx> BeamSectionList { get; set; } = new List<BeamSectionDx>();
+        public List<HydraulicSectionDx> HydraulicSectionList { get; set; } = new List<HydraulicSectionDx>();
+        public List<WaleSectionDx> WaleSectionList { get; set; } = new List<WaleSectionDx>();
+        public List<SurfaceDx> SurfaceList { get; set; } = new List<SurfaceDx>();
+        public List<NodeDx> NodeList { get; set; } = new List<NodeDx>();
+
+        private static void AddOrReplace<T>(List<T> list, T item) where T : DeepExEntity
+        {
+            int i = list.FindIndex(x => x.Tag == item.Tag);
+            if (i >= 0) list[i] = item; else list.Add(item);
+        }
+
+        public void AddWallTemplate(WallTemplateDx t) { WallTemplateList.Add(t); }
+        public void AddWallSection(WallSectionDx s) { WallSectionList.Add(s); }
+        public void AddHydraulicSection(HydraulicSectionDx s) { AddOrReplace(HydraulicSectionList, s); }
+        public void AddWaleSection(WaleSectionDx s) { AddOrReplace(WaleSectionList, s); }
+        /// <summary>Adds the beam section, or replaces the one of the same tag.</summary>
+        public void UpdateBeamSection(BeamSectionDx s) { AddOrReplace(BeamSectionList, s); }
+        public void AddSurface(SurfaceDx s) { SurfaceList.Add(s); }
+        public void AddNode(NodeDx n) { NodeList.Add(n); }
+
+        public void ClearWallDefinitions()
+        {
+            WallTemplateList.Clear();
+            WallSectionList.Clear();
+        }
+
+        public void ResetSurfaces() { SurfaceList.Clear(); }
+        public void ResetNodes() { NodeList.Clear(); }
+
+        public WallTemplateDx GetWallTemplateByTag(string tag) { return WallTemplateList.FirstOrDefault(x => x.Tag == tag); }
+        public WallSectionDx GetWallSectionByTag(string tag) { return WallSectionList.FirstOrDefault(x => x.Tag == tag); }
+        public int GetWallSectionIndexByTag(string tag) { return WallSectionList.FindIndex(x => x.Tag == tag); }
+
+        public WallSectionDx GetWallSectionByIndex(int index)
+        {
+            return index >= 0 && index < WallSectionList.Count ? WallSectionList[index] : null;
+        }
+
+        public BeamSectionDx GetBeamSectionByTag(string tag) { return BeamSectionList.FirstOrDefault(x => x.Tag == tag); }
+        public HydraulicSectionDx GetHydraulicSectionByTag(string tag) { return HydraulicSectionList.FirstOrDefault(x => x.Tag == tag); }
+        public WaleSectionDx GetWaleSectionByTag(string tag) { return WaleSectionList.FirstOrDefault(x => x.Tag == tag); }
+        public NodeDx GetNodeByTag(string tag) { return NodeList.FirstOrDefault(x => x.Tag == tag); }
+    }
+}

@@ -1,0 +1,39 @@
+// Stand-in for DeepExCloud.CloudServiceWrapper, the licence and cloud server's client. The server
+// can't be had, so every sign-in is refused: no user, password, code or setting lets it pass.
+namespace DeepExCloud
+{
+    public class CloudServiceWrapper
+    {
+        /// <summary>
+        /// The reply's cipher. The stand-in has no server key to share, so it leaves text as it is.
+        /// </summary>
+        public CloudCipher aes = new CloudCipher();
+
+        /// <summary>
+        /// Always the refusal: status, time stamp, order date, product code, modules, network flag,
+        /// days left and chat data, all empty but the status.
+        /// </summary>
+        public string Connect(string userName, string password, string activationCode, string productCode)
+        {
+            return aes.EncryptToString("REFUSED|||||0|0|");
+        }
+
+        public string Disconnect(string userName, string password, string activationCode)
+        {
+            return aes.EncryptToString("REFUSED");
+        }
+    }
+
+    public class CloudCipher
+    {
+        public string EncryptToString(string text)
+        {
+            return text;
+        }
+
+        public string DecryptString(string text)
+        {
+            return text;
+        }
+    }
+}

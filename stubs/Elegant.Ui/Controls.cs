@@ -1,0 +1,330 @@
+// Stand-in for Elegant.Ui: its plain controls, each on the WinForms control that it resembles,
+// with the library's extra properties (Id, ScreenTip, KeyTip, images per state, ...) as plain ones.
+using System;
+using System.Collections.Generic;
+using System.Drawing;
+using WF = System.Windows.Forms;
+
+namespace Elegant.Ui
+{
+    /// <summary>Toggle buttons, check boxes and radio buttons that share a RadioGroupName are pressed one at a time.</summary>
+    internal static class RadioGroups
+    {
+        static readonly List<WeakReference<ToggleButtonBase>> all = new List<WeakReference<ToggleButtonBase>>();
+        internal static void Register(ToggleButtonBase b) { lock (all) all.Add(new WeakReference<ToggleButtonBase>(b)); }
+        internal static void Pressed(ToggleButtonBase b)
+        {
+            if (string.IsNullOrEmpty(b.RadioGroupName)) return;
+            var others = new List<ToggleButtonBase>();
+            lock (all)
+            {
+                all.RemoveAll(w => !w.TryGetTarget(out var t) || ((WF.Control)t).IsDisposed);
+                foreach (var w in all)
+                    if (w.TryGetTarget(out var t) && t != b && t.Pressed && t.RadioGroupName == b.RadioGroupName) others.Add(t);
+            }
+            foreach (var t in others) t.Pressed = false;
+        }
+    }
+
+    public class Button : WF.Button, ButtonBase
+    {
+        public Button() { UseVisualStyleBackColor = true; }
+        /// <summary>A click on the button itself (for a split button: not on its arrow).</summary>
+        public event EventHandler ButtonClick;
+        protected override void OnClick(EventArgs e) { base.OnClick(e); ButtonClick?.Invoke(this, e); }
+        public string Id { get; set; }
+        public string KeyTip { get; set; }
+        public bool WordWrap { get; set; } = true;
+        public string InformativenessMinimumLevel { get; set; }
+        public string InformativenessFixedLevel { get; set; }
+        public string DescriptionText { get; set; }
+        ScreenTip screenTip;
+        public ScreenTip ScreenTip => screenTip ?? (screenTip = new ScreenTip(this));
+        ControlImages large, small;
+        public ControlImages LargeImages => large ?? (large = new ControlImages(ShowImage));
+        public ControlImages SmallImages => small ?? (small = new ControlImages(ShowImage));
+        void ShowImage()
+        {
+            var big = Height >= 40 ? large?.Default : null;
+            var img = big ?? small?.Default ?? large?.Default;
+            if (img != null) { Image = img; TextImageRelation = big != null ? WF.TextImageRelation.ImageAboveText : WF.TextImageRelation.ImageBeforeText; }
+        }
+        public Image DefaultSmallImage { get => SmallImages.GetImage(RibbonGroupState.Normal); set => SmallImages.SetImage(RibbonGroupState.Normal, value); }
+        public Image DefaultLargeImage { get => LargeImages.GetImage(RibbonGroupState.Normal); set => LargeImages.SetImage(RibbonGroupState.Normal, value); }
+    }
+
+    public class ToggleButton : WF.CheckBox, ToggleButtonBase
+    {
+        public ToggleButton() { Appearance = WF.Appearance.Button; TextAlign = ContentAlignment.MiddleCenter; RadioGroups.Register(this); }
+        public string Id { get; set; }
+        public string KeyTip { get; set; }
+        public bool WordWrap { get; set; } = true;
+        public string RadioGroupName { get; set; }
+        public string InformativenessMinimumLevel { get; set; }
+        public string InformativenessFixedLevel { get; set; }
+        public string DescriptionText { get; set; }
+        public bool Pressed { get => Checked; set => Checked = value; }
+        public event EventHandler PressedChanged;
+        protected override void OnCheckedChanged(EventArgs e)
+        {
+            base.OnCheckedChanged(e);
+            if (Checked) RadioGroups.Pressed(this);
+            PressedChanged?.Invoke(this, e);
+        }
+        protected override void OnClick(EventArgs e)
+        {
+            // a pressed button of a radio group stays pressed when clicked again
+            if (Checked && !string.IsNullOrEmpty(RadioGroupName)) { AutoCheck = false; base.OnClick(e); AutoCheck = true; }
+            else base.OnClick(e);
+        }
+        ScreenTip screenTip;
+        public ScreenTip ScreenTip => screenTip ?? (screenTip = new ScreenTip(this));
+        ControlImages large, small;
+        public ControlImages LargeImages => large ?? (large = new ControlImages(ShowImage));
+        public ControlImages SmallImages => small ?? (small = new ControlImages(ShowImage));
+        void ShowImage()
+        {
+            var big = Height >= 40 ? large?.Default : null;
+            var img = big ?? small?.Default ?? large?.Default;
+            if (img != null) { Image = img; TextImageRelation = big != null ? WF.TextImageRelation.ImageAboveText : WF.TextImageRelation.ImageBeforeText; }
+        }
+        public Image DefaultSmallImage { get => SmallImages.GetImage(RibbonGroupState.Normal); set => SmallImages.SetImage(RibbonGroupState.Normal, value); }
+        public Image DefaultLargeImage { get => LargeImages.GetImage(RibbonGroupState.Normal); set => LargeImages.SetImage(RibbonGroupState.Normal, value); }
+    }
+
+    public class CheckBox : WF.CheckBox, ToggleButtonBase
+    {
+        public CheckBox() { RadioGroups.Register(this); }
+        public string Id { get; set; }
+        public string KeyTip { get; set; }
+        public bool WordWrap { get; set; } = true;
+        public string RadioGroupName { get; set; }
+        public string InformativenessMinimumLevel { get; set; }
+        public string InformativenessFixedLevel { get; set; }
+        public bool Pressed { get => Checked; set => Checked = value; }
+        protected override void OnCheckedChanged(EventArgs e) { base.OnCheckedChanged(e); if (Checked) RadioGroups.Pressed(this); }
+        ScreenTip screenTip;
+        public ScreenTip ScreenTip => screenTip ?? (screenTip = new ScreenTip(this));
+        ControlImages large, small;
+        public ControlImages LargeImages => large ?? (large = new ControlImages(ShowImage));
+        public ControlImages SmallImages => small ?? (small = new ControlImages(ShowImage));
+        void ShowImage() { var img = small?.Default ?? large?.Default; if (img != null) Image = img; }
+    }
+
+    public class RadioButton : WF.RadioButton, ToggleButtonBase
+    {
+        public RadioButton() { RadioGroups.Register(this); }
+        public string Id { get; set; }
+        public string KeyTip { get; set; }
+        public bool WordWrap { get; set; } = true;
+        public string RadioGroupName { get; set; }
+        public string InformativenessMinimumLevel { get; set; }
+        public string InformativenessFixedLevel { get; set; }
+        public bool Pressed { get => Checked; set => Checked = value; }
+        protected override void OnCheckedChanged(EventArgs e) { base.OnCheckedChanged(e); if (Checked) RadioGroups.Pressed(this); }
+        ScreenTip screenTip;
+        public ScreenTip ScreenTip => screenTip ?? (screenTip = new ScreenTip(this));
+        ControlImages large, small;
+        public ControlImages LargeImages => large ?? (large = new ControlImages(ShowImage));
+        public ControlImages SmallImages => small ?? (small = new ControlImages(ShowImage));
+        void ShowImage() { var img = small?.Default ?? large?.Default; if (img != null) Image = img; }
+    }
+
+    public class TextBox : WF.TextBox, TextEditorBasedControl<WF.TextBox>
+    {
+        readonly EditorLabel side;
+        public TextBox() { side = new EditorLabel(this); }
+        public int TextEditorWidth { get => side.EditorWidth; set => side.EditorWidth = value; }
+        public string LabelText { get => side.Text; set => side.Text = value; }
+        protected override void SetBoundsCore(int x, int y, int width, int height, WF.BoundsSpecified specified)
+        {
+            if (side == null || side.Applying) { base.SetBoundsCore(x, y, width, height, specified); return; }
+            var r = side.Inner(new Rectangle(x, y, width, height));
+            base.SetBoundsCore(r.X, r.Y, r.Width, r.Height, specified | WF.BoundsSpecified.All);
+            side.Place();
+        }
+        public string Id { get; set; }
+        public string KeyTip { get; set; }
+        public string InformativenessMinimumLevel { get; set; }
+        public string InformativenessFixedLevel { get; set; }
+        ScreenTip screenTip;
+        public ScreenTip ScreenTip => screenTip ?? (screenTip = new ScreenTip(this));
+        ControlImages large, small;
+        public ControlImages LargeImages => large ?? (large = new ControlImages());
+        public ControlImages SmallImages => small ?? (small = new ControlImages());
+    }
+
+    public class Label : WF.Label, Control
+    {
+        public string Id { get; set; }
+        public ContentAlignment TextAlignment { get => TextAlign; set => TextAlign = value; }
+        public string KeyTip { get; set; }
+        public string InformativenessMinimumLevel { get; set; }
+        public string InformativenessFixedLevel { get; set; }
+        ScreenTip screenTip;
+        public ScreenTip ScreenTip => screenTip ?? (screenTip = new ScreenTip(this));
+        ControlImages large, small;
+        public ControlImages LargeImages => large ?? (large = new ControlImages(ShowImage));
+        public ControlImages SmallImages => small ?? (small = new ControlImages(ShowImage));
+        void ShowImage() { var img = small?.Default ?? large?.Default; if (img != null) Image = img; }
+    }
+
+    public class Panel : WF.Panel, Control
+    {
+        public string Id { get; set; }
+        public bool UseVisualThemeForBackground { get; set; }
+    }
+
+    public class GroupBox : WF.GroupBox, Control
+    {
+        public string Id { get; set; }
+    }
+
+    public class SplitContainer : WF.SplitContainer, Control
+    {
+        public string Id { get; set; }
+    }
+
+    public class ComboBox : WF.ComboBox, InputControlWithLabel
+    {
+        readonly EditorLabel side;
+        public ComboBox() { side = new EditorLabel(this); }
+        public int TextEditorWidth { get => side.EditorWidth; set => side.EditorWidth = value; }
+        public string LabelText { get => side.Text; set => side.Text = value; }
+        protected override void SetBoundsCore(int x, int y, int width, int height, WF.BoundsSpecified specified)
+        {
+            if (side == null || side.Applying) { base.SetBoundsCore(x, y, width, height, specified); return; }
+            var r = side.Inner(new Rectangle(x, y, width, height));
+            base.SetBoundsCore(r.X, r.Y, r.Width, r.Height, specified | WF.BoundsSpecified.All);
+            side.Place();
+        }
+        public string Id { get; set; }
+        public string KeyTip { get; set; }
+        public bool Editable { get; set; } = true;
+        public WF.HorizontalAlignment TextAlign { get; set; }
+        public string LabelAreaWidthTemplate { get; set; }
+        public string InformativenessMinimumLevel { get; set; }
+        public string InformativenessFixedLevel { get; set; }
+        ScreenTip screenTip;
+        public ScreenTip ScreenTip => screenTip ?? (screenTip = new ScreenTip(this));
+        ControlImages large, small;
+        public ControlImages LargeImages => large ?? (large = new ControlImages());
+        public ControlImages SmallImages => small ?? (small = new ControlImages());
+    }
+
+    public class NumericUpDown : WF.NumericUpDown, InputControlWithLabel
+    {
+        readonly EditorLabel side;
+        public NumericUpDown() { side = new EditorLabel(this); }
+        public int TextEditorWidth { get => side.EditorWidth; set => side.EditorWidth = value; }
+        public string LabelText { get => side.Text; set => side.Text = value; }
+        protected override void SetBoundsCore(int x, int y, int width, int height, WF.BoundsSpecified specified)
+        {
+            if (side == null || side.Applying) { base.SetBoundsCore(x, y, width, height, specified); return; }
+            var r = side.Inner(new Rectangle(x, y, width, height));
+            base.SetBoundsCore(r.X, r.Y, r.Width, r.Height, specified | WF.BoundsSpecified.All);
+            side.Place();
+        }
+        public string Id { get; set; }
+        public FontStyle BannerTextStyle { get; set; }
+        public Image EditorImage { get; set; }
+        public string KeyTip { get; set; }
+        public string InformativenessMinimumLevel { get; set; }
+        public string InformativenessFixedLevel { get; set; }
+        ScreenTip screenTip;
+        public ScreenTip ScreenTip => screenTip ?? (screenTip = new ScreenTip(this));
+        ControlImages large, small;
+        public ControlImages LargeImages => large ?? (large = new ControlImages());
+        public ControlImages SmallImages => small ?? (small = new ControlImages());
+    }
+
+    public class ListBox : WF.ListBox, Control
+    {
+        public string Id { get; set; }
+        public bool AutoScroll { get; set; }
+        public int SelectedItemIndex { get => SelectedIndex; set => SelectedIndex = value; }
+        public event EventHandler SelectionChanged;
+        protected override void OnSelectedIndexChanged(EventArgs e) { base.OnSelectedIndexChanged(e); SelectionChanged?.Invoke(this, e); }
+    }
+
+    public class DateTimePicker : WF.DateTimePicker, Control
+    {
+        public string Id { get; set; }
+        public int TextEditorWidth { get; set; }
+    }
+
+    public class ColorDialog : WF.ColorDialog { }
+
+    /// <summary>A thin line between controls.</summary>
+    public class Separator : WF.Control, Control
+    {
+        SeparatorOrientation orientation = SeparatorOrientation.Vertical;
+        public Separator() { SetStyle(WF.ControlStyles.ResizeRedraw | WF.ControlStyles.SupportsTransparentBackColor, true); TabStop = false; }
+        public string Id { get; set; }
+        public SeparatorOrientation Orientation { get => orientation; set { orientation = value; Invalidate(); } }
+        protected override Size DefaultSize => new Size(6, 60);
+        protected override void OnPaint(WF.PaintEventArgs e)
+        {
+            base.OnPaint(e);
+            using (var pen = new Pen(SystemColors.ControlDark))
+            {
+                if (orientation == SeparatorOrientation.Horizontal) e.Graphics.DrawLine(pen, 0, Height / 2, Width, Height / 2);
+                else e.Graphics.DrawLine(pen, Width / 2, 0, Width / 2, Height);
+            }
+        }
+    }
+
+    public class HorizontalScrollBar : WF.HScrollBar, Control
+    {
+        int last;
+        public string Id { get; set; }
+        public new event EventHandler<ScrollBarValueChangedEventArgs> ValueChanged;
+        protected override void OnValueChanged(EventArgs e)
+        {
+            base.OnValueChanged(e);
+            int old = last; last = Value;
+            ValueChanged?.Invoke(this, new ScrollBarValueChangedEventArgs(old, Value));
+        }
+    }
+
+    public class VerticalScrollBar : WF.VScrollBar, Control
+    {
+        int last;
+        public string Id { get; set; }
+        public new event EventHandler<ScrollBarValueChangedEventArgs> ValueChanged;
+        protected override void OnValueChanged(EventArgs e)
+        {
+            base.OnValueChanged(e);
+            int old = last; last = Value;
+            ValueChanged?.Invoke(this, new ScrollBarValueChangedEventArgs(old, Value));
+        }
+    }
+
+    public class Slider : WF.TrackBar, Control
+    {
+        int last;
+        public string Id { get; set; }
+        public new event EventHandler<SliderValueChangedEventArgs> ValueChanged;
+        protected override void OnValueChanged(EventArgs e)
+        {
+            base.OnValueChanged(e);
+            int old = last; last = Value;
+            ValueChanged?.Invoke(this, new SliderValueChangedEventArgs(old, Value));
+        }
+    }
+
+    public class TabControl : WF.TabControl, Control
+    {
+        public string Id { get; set; }
+        public WF.TabPage SelectedTabPage { get => SelectedTab; set => SelectedTab = value; }
+    }
+
+    public class TabPage : WF.TabPage, Control
+    {
+        public TabPage() { }
+        public TabPage(string text) : base(text) { }
+        public string Id { get; set; }
+        public WF.Control ActiveControl { get; set; }
+        public string KeyTip { get; set; }
+    }
+}

@@ -1,0 +1,59 @@
+// Stand-in for Elegant.Ui: the label of an input control (LabelText). The designer gives the
+// whole control its bounds and the editor's width (TextEditorWidth); the editor takes the right
+// part and a WinForms label beside it, in the same parent, takes the left part.
+using System.Drawing;
+using WF = System.Windows.Forms;
+
+namespace Elegant.Ui
+{
+    internal sealed class EditorLabel
+    {
+        readonly WF.Control editor;
+        WF.Label label;
+        Rectangle outer;
+        string text;
+        int editorWidth;
+        internal bool Applying;
+
+        internal EditorLabel(WF.Control editor)
+        {
+            this.editor = editor;
+            editor.ParentChanged += (s, e) => Place();
+            editor.VisibleChanged += (s, e) => Place();
+            editor.EnabledChanged += (s, e) => Place();
+        }
+
+        internal string Text { get => text; set { text = value; Reapply(); } }
+        internal int EditorWidth { get => editorWidth; set { editorWidth = value; Reapply(); } }
+        bool Active => !string.IsNullOrEmpty(text) && editorWidth > 0 && outer.Width > editorWidth && editor.Dock == WF.DockStyle.None;
+
+        /// <summary>The bounds the editor takes when the whole control is asked to take r.</summary>
+        internal Rectangle Inner(Rectangle r)
+        {
+            if (Active && r.Width == editorWidth) r = new Rectangle(r.X - (outer.Width - editorWidth), r.Y, outer.Width, r.Height); // a move keeps the label
+            outer = r;
+            return Active ? new Rectangle(r.Right - editorWidth, r.Y, editorWidth, r.Height) : r;
+        }
+
+        void Reapply()
+        {
+            if (outer.IsEmpty) outer = editor.Bounds;
+            var r = Inner(outer);
+            Applying = true;
+            try { editor.Bounds = r; } finally { Applying = false; }
+            Place();
+        }
+
+        internal void Place()
+        {
+            if (!Active || editor.Parent == null) { if (label != null) label.Visible = false; return; }
+            if (label == null) label = new WF.Label { AutoSize = false, TextAlign = ContentAlignment.MiddleLeft };
+            if (label.Parent != editor.Parent) editor.Parent.Controls.Add(label);
+            label.Text = text;
+            label.Font = editor.Font;
+            label.Bounds = new Rectangle(outer.X, outer.Y, outer.Width - editorWidth, outer.Height);
+            label.Visible = editor.Visible;
+            label.Enabled = editor.Enabled;
+        }
+    }
+}

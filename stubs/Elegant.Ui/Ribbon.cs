@@ -1,0 +1,169 @@
+// Stand-in for Elegant.Ui: the ribbon shown as plain WinForms tabs -- Ribbon is a TabControl,
+// RibbonTabPage a TabPage that lines its groups up left to right, RibbonGroup a captioned panel
+// that stacks its controls in columns; the application menu is a popup opened from a "File" button.
+using System;
+using System.ComponentModel;
+using System.Drawing;
+using WF = System.Windows.Forms;
+
+namespace Elegant.Ui
+{
+    public class Ribbon : WF.TabControl, Control
+    {
+        ApplicationMenu appMenu;
+        WF.Button appButton;
+        public Ribbon() { Dock = WF.DockStyle.Top; Height = 128; }
+        public string Id { get; set; }
+        public WF.TabPage CurrentTabPage { get => SelectedTab; set => SelectedTab = value; }
+        public ApplicationMenu ApplicationMenu { get => appMenu; set { appMenu = value; PlaceAppButton(); } }
+        protected override void OnParentChanged(EventArgs e) { base.OnParentChanged(e); PlaceAppButton(); }
+        protected override void OnLayout(WF.LayoutEventArgs e) { base.OnLayout(e); PlaceAppButton(); }
+        void PlaceAppButton()
+        {
+            if (appMenu == null || Parent == null) return;
+            if (appButton == null)
+            {
+                appButton = new WF.Button { Text = "File", Size = new Size(48, 20), Anchor = WF.AnchorStyles.Top | WF.AnchorStyles.Right, TabStop = false };
+                appButton.Click += (s, e) => appMenu?.Show(appButton);
+            }
+            if (appButton.Parent != Parent) Parent.Controls.Add(appButton);
+            appButton.Location = new Point(Right - appButton.Width - 2, Top);
+            appButton.BringToFront();
+        }
+    }
+
+    public class RibbonTabPage : WF.TabPage, Control
+    {
+        public string Id { get; set; }
+        public string KeyTip { get; set; }
+        /// <summary>Lines the visible groups up from left to right, in the order they were added.</summary>
+        protected override void OnLayout(WF.LayoutEventArgs e)
+        {
+            base.OnLayout(e);
+            int x = 2;
+            for (int i = 0; i < Controls.Count; i++)
+            {
+                var c = Controls[i];
+                if (!c.Visible || !(c is RibbonGroup || c is Separator || c is ButtonGroup)) continue;
+                c.Location = new Point(x, 2);
+                if (c.Height != ClientSize.Height - 4 && ClientSize.Height > 10) c.Height = ClientSize.Height - 4;
+                x += c.Width + 2;
+            }
+        }
+        protected override void OnControlAdded(WF.ControlEventArgs e) { base.OnControlAdded(e); e.Control.VisibleChanged += (s, a) => PerformLayout(); }
+    }
+
+    /// <summary>A captioned group that stacks its controls top-down in columns, as a ribbon group does.</summary>
+    public class RibbonGroup : WF.Panel, Control
+    {
+        const int CaptionHeight = 16;
+        public RibbonGroup() { SetStyle(WF.ControlStyles.ResizeRedraw, true); Width = 60; Height = 96; }
+        public string Id { get; set; }
+        public string KeyTip { get; set; }
+        public RibbonGroupState State { get; set; }
+        [Browsable(true)] public override string Text { get => base.Text; set { base.Text = value; Invalidate(); } }
+        ControlImages large, small;
+        public ControlImages LargeImages => large ?? (large = new ControlImages());
+        public ControlImages SmallImages => small ?? (small = new ControlImages());
+        protected override void OnLayout(WF.LayoutEventArgs e)
+        {
+            base.OnLayout(e);
+            int h = Math.Max(20, Height - CaptionHeight - 4), x = 3, y = 2, colW = 0;
+            for (int i = 0; i < Controls.Count; i++)
+            {
+                var c = Controls[i];
+                if (!c.Visible) continue;
+                if (y > 2 && y + c.Height > h) { x += colW + 3; y = 2; colW = 0; }
+                c.Location = new Point(x, y);
+                y += c.Height + 1;
+                colW = Math.Max(colW, c.Width);
+            }
+            int w = Math.Max(x + colW + 3, TextRenderer(Text) + 8);
+            if (Width != w) Width = w;
+        }
+        static int TextRenderer(string s) => string.IsNullOrEmpty(s) ? 0 : WF.TextRenderer.MeasureText(s, WF.Control.DefaultFont).Width;
+        protected override void OnControlAdded(WF.ControlEventArgs e) { base.OnControlAdded(e); e.Control.VisibleChanged += (s, a) => PerformLayout(); e.Control.SizeChanged += (s, a) => PerformLayout(); }
+        protected override void OnPaint(WF.PaintEventArgs e)
+        {
+            base.OnPaint(e);
+            var r = new Rectangle(0, Height - CaptionHeight, Width, CaptionHeight);
+            WF.TextRenderer.DrawText(e.Graphics, Text, Font, r, SystemColors.GrayText, WF.TextFormatFlags.HorizontalCenter | WF.TextFormatFlags.VerticalCenter);
+            using (var pen = new Pen(SystemColors.ControlLight)) e.Graphics.DrawLine(pen, Width - 1, 2, Width - 1, Height - 2);
+        }
+    }
+
+    /// <summary>A set of tab pages shown only for some task; here it only keeps its pages and caption.</summary>
+    public class RibbonContextualTabGroup : Component
+    {
+        public RibbonContextualTabGroup() { }
+        public RibbonContextualTabGroup(IContainer container) { container?.Add(this); }
+        public string Id { get; set; }
+        public string Text { get; set; }
+        public Color Color { get; set; }
+        public bool Visible { get; set; }
+        public System.Collections.Generic.List<RibbonTabPage> TabPages { get; } = new System.Collections.Generic.List<RibbonTabPage>();
+    }
+
+    /// <summary>The ribbon's file menu: its items on the left, a right pane, and an exit button.</summary>
+    public class ApplicationMenu : PopupMenu
+    {
+        public ApplicationMenu() { }
+        public ApplicationMenu(IContainer container) : base(container) { }
+        public WF.Control RightPaneControl { get; set; }
+        public event EventHandler ExitButtonClick;
+        public event EventHandler OptionsButtonClick;
+        protected override WF.Control CreateContent()
+        {
+            var left = base.CreateContent();
+            var all = new WF.TableLayoutPanel { ColumnCount = 2, RowCount = 2, AutoSize = true };
+            left.Parent?.Controls.Remove(left);
+            all.Controls.Add(left, 0, 0);
+            if (RightPaneControl != null) { RightPaneControl.Parent?.Controls.Remove(RightPaneControl); if (RightPaneControl.Width < 200) RightPaneControl.Size = new Size(250, Math.Max(left.Height, 200)); all.Controls.Add(RightPaneControl, 1, 0); }
+            var exit = new WF.Button { Text = "Exit", AutoSize = true, Anchor = WF.AnchorStyles.Right };
+            exit.Click += (s, e) => { Hide(); ExitButtonClick?.Invoke(this, EventArgs.Empty); };
+            all.Controls.Add(exit, 1, 1);
+            all.Size = all.PreferredSize;
+            return all;
+        }
+    }
+
+    public class ApplicationMenuRightPanePopupMenu : PopupMenu
+    {
+        public ApplicationMenuRightPanePopupMenu() { }
+        public ApplicationMenuRightPanePopupMenu(IContainer container) : base(container) { }
+    }
+
+    public class RecentDocumentsControlItemClickEventArgs : EventArgs
+    {
+        public RecentDocumentsControlItemClickEventArgs(object item) { Item = item; }
+        public object Item { get; }
+    }
+
+    /// <summary>A list of recent documents; a click on one raises ItemClick with it.</summary>
+    public class RecentDocumentsControl : WF.ListBox, Control
+    {
+        public string Id { get; set; }
+        public event EventHandler<RecentDocumentsControlItemClickEventArgs> ItemClick;
+        protected override void OnMouseClick(WF.MouseEventArgs e)
+        {
+            base.OnMouseClick(e);
+            int i = IndexFromPoint(e.Location);
+            if (i >= 0 && i < Items.Count) ItemClick?.Invoke(this, new RecentDocumentsControlItemClickEventArgs(Items[i]));
+        }
+    }
+
+    /// <summary>Gives its form the library's frame; here the form keeps its own frame.</summary>
+    public class FormFrameSkinner : Component
+    {
+        public FormFrameSkinner() { }
+        public FormFrameSkinner(IContainer container) { container?.Add(this); }
+        public WF.Form Form { get; set; }
+        public bool AllowGlass { get; set; } = true;
+    }
+
+    /// <summary>A bar of navigation buttons: a panel that stacks its controls.</summary>
+    public class NavigationBar : WF.Panel, Control
+    {
+        public string Id { get; set; }
+    }
+}
