@@ -147,7 +147,8 @@ Public Class MohrCoulombOpt
         For i = 0 To 2
             For j = 0 To 2
                 If i <> j Then
-                    Dim gij As Double = G
+                    ' repeated trial values: the limit of G (s_i - s_j) / (st_i - st_j), from Dpep
+                    Dim gij As Double = (Dpep(i, i) - Dpep(i, j) - Dpep(j, i) + Dpep(j, j)) / 4
                     If Math.Abs(st(i) - st(j)) > 0.000000001 * (Math.Abs(st(i)) + Math.Abs(st(j)) + 1) Then gij = G * (s(i) - s(j)) / (st(i) - st(j))
                     Ct(i, j, i, j) = gij : Ct(i, j, j, i) = gij
                 End If
@@ -179,7 +180,7 @@ Public Class MohrCoulombOpt
         Dim n As Integer = pairs.GetLength(0)
         Dim Db(n - 1, 2) As Double
         Dim bv(2) As Double
-        For k = 0 To n - 1
+        For k As Integer = 0 To n - 1
             bv = {0, 0, 0}
             bv(pairs(k, 0)) = 1 + Math.Sin(psi)
             bv(pairs(k, 1)) = -(1 - Math.Sin(psi))
@@ -192,13 +193,13 @@ Public Class MohrCoulombOpt
         Dim av(n - 1, 2) As Double
         For it = 1 To 50
             s = st.Clone
-            For k = 0 To n - 1
+            For k As Integer = 0 To n - 1
                 For i = 0 To 2
                     s(i) -= dl(k) * Db(k, i)
                 Next
             Next
             Dim f(n - 1) As Double, fmax As Double = 0
-            For k = 0 To n - 1
+            For k As Integer = 0 To n - 1
                 Dim gmax, gmin As Double
                 f(k) = YieldF(s(pairs(k, 0)), s(pairs(k, 1)))
                 YieldGrad(s(pairs(k, 0)), s(pairs(k, 1)), gmax, gmin)
@@ -209,7 +210,7 @@ Public Class MohrCoulombOpt
                 av(k, pairs(k, 1)) = gmin
                 fmax = Math.Max(fmax, Math.Abs(f(k)))
             Next
-            For k = 0 To n - 1
+            For k As Integer = 0 To n - 1
                 For m = 0 To n - 1
                     A(k, m) = av(k, 0) * Db(m, 0) + av(k, 1) * Db(m, 1) + av(k, 2) * Db(m, 2)
                 Next
@@ -225,7 +226,7 @@ Public Class MohrCoulombOpt
                 dl(1) += (A(0, 0) * f(1) - A(1, 0) * f(0)) / det
             End If
         Next
-        For k = 0 To n - 1
+        For k As Integer = 0 To n - 1
             If Double.IsNaN(dl(k)) OrElse dl(k) < 0 Then Return False
         Next
         ' consistent tangent in principal stresses: Dp - sum (Dp b_k) Ainv_km (a_m' Dp)
@@ -240,7 +241,7 @@ Public Class MohrCoulombOpt
         For i = 0 To 2
             For j = 0 To 2
                 Dim sum As Double = Dp(i, j)
-                For k = 0 To n - 1
+                For k As Integer = 0 To n - 1
                     For m = 0 To n - 1
                         Dim aDj As Double = av(m, 0) * Dp(0, j) + av(m, 1) * Dp(1, j) + av(m, 2) * Dp(2, j)
                         sum -= Db(k, i) * Ainv(k, m) * aDj
@@ -412,7 +413,7 @@ Public Class MohrCoulombOpt
             ev(0, 0) = 1 : ev(1, 0) = 0 : ev(2, 0) = 0
             ev(0, 1) = 0 : ev(1, 1) = 1 : ev(2, 1) = 0
         Else
-            For k = 0 To 1
+            For k As Integer = 0 To 1
                 ' E_k = (S - s_other I) / (s_k - s_other)
                 Dim so As Double = s(1 - k)
                 ev(0, k) = (sxx - so) / (s(k) - so)

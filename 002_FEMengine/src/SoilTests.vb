@@ -307,7 +307,15 @@ Public Class SoilTest
             F2(i, 0) = F(i)
         Next
 
-        dd = Dn2.Solve(F2)
+        ' On an edge of the yield surface (Mohr-Coulomb, Hoek-Brown in triaxial compression) the
+        ' lateral block is singular: the two lateral strains may split in any way. The least-norm
+        ' solution keeps them equal; a plain solve jumps along the null direction.
+        Dim svd = Dn2.Svd(True)
+        For k As Integer = 0 To 1
+            If svd.S(k) > 0.000001 * svd.S(0) Then
+                dd = dd + svd.VT.Row(k).ToColumnMatrix() * (svd.U.Column(k).DotProduct(F2.Column(0)) / svd.S(k))
+            End If
+        Next
         Return New Double() {dd(0, 0), dd(1, 0)}
     End Function
 

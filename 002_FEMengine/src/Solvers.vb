@@ -7,24 +7,10 @@ Imports System.Diagnostics
 Module Solvers
     ''' <summary>
     ''' Arrays go to the native library as SAFEARRAYs by reference, while nnz and n go by value.
+    ''' The native superLUforVB.dll is not to be had here; stubs/NativeSolvers stands in for it.
     ''' </summary>
-    ''' The native superLUforVB.dll is not to be had here: the same call is served by the sparse
-    ''' LU of the CSparse package. Column-compressed, zero-based: column j holds the entries
-    ''' xaSafe(j) to xaSafe(j+1)-1 with rows asubSafe and values aSafe. The solution replaces rhsSafe.
     Public Function SuperLUsolve(ByRef aSafe As Double(), ByRef rhsSafe As Double(), ByRef asubSafe As Integer(), ByRef xaSafe As Integer(), ByVal nnz As Integer, ByVal n As Integer) As Integer
-        Dim A As New CSparse.Storage.CoordinateStorage(Of Double)(n, n, nnz)
-        For j = 0 To n - 1
-            For k = xaSafe(j) To xaSafe(j + 1) - 1
-                A.At(asubSafe(k), j, aSafe(k))
-            Next
-        Next
-        Dim lu = CSparse.Double.Factorization.SparseLU.Create(CSparse.Double.SparseMatrix.OfIndexed(A), CSparse.ColumnOrdering.MinimumDegreeAtPlusA, 1.0)
-        Dim x(n - 1) As Double
-        lu.Solve(rhsSafe.Take(n).ToArray(), x)
-        For i = 0 To n - 1
-            rhsSafe(i) = x(i)
-        Next
-        Return 0
+        Return NativeSolvers.SuperLUforVB.SuperLUsolve(aSafe, rhsSafe, asubSafe, xaSafe, nnz, n)
     End Function
 
 

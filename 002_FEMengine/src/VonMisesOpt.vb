@@ -162,6 +162,57 @@ Public Class VonMisesOpt
     End Sub
 
     ''' <summary>
+    ''' Principal directions fixed, as in the sibling laws: de and Sn hold the three normal
+    ''' components. The stress is kept as in the plane strain state (xx, yy, xy, zz).
+    ''' </summary>
+    Overrides Sub CalculationSnPrinc(ByRef de() As Double, ByRef Sn() As Double)
+        Dim ev As Double = ee(0) + de(0) + ee(1) + de(1) + ee(2) + de(2)
+        Dim ed(2) As Double
+        For i = 0 To 2
+            ed(i) = ee(i) + de(i) - ev / 3
+        Next
+        Dim Sm As Double = K * ev
+        Dim se0 As Double = Math.Sqrt(3 * 2 * G ^ 2 * (ed(0) ^ 2 + ed(1) ^ 2 + ed(2) ^ 2))
+        Dim tau As Double = 2 * G
+        IsYielded = (se0 - co) / co > tol
+        If IsYielded Then
+            dg = (se0 - co) / (3 * G)
+            tau = 2 * G * (1 - 3 * G * dg / se0)
+        Else
+            dg = 0
+        End If
+        Sn = {tau * ed(0) + Sm, tau * ed(1) + Sm, tau * ed(2) + Sm}
+        stotTemp(0) = Sn(0)
+        stotTemp(1) = Sn(1)
+        stotTemp(2) = 0
+        stotTemp(3) = Sn(2)
+        For i = 0 To 2
+            eeTemp(i) = tau / (2 * G) * ed(i) + ev / 3
+            etotTemp(i) = etot(i) + de(i)
+        Next
+        etotalplasticTemp = etotalplastic + dg
+    End Sub
+
+    Overrides Sub CalculationDnPrinc(ByRef Dn(,) As Double)
+        Dim sp() As Double = {stotTemp(0), stotTemp(1), stotTemp(3)}
+        Dim spm As Double = (sp(0) + sp(1) + sp(2)) / 3
+        Dim sd() As Double = {sp(0) - spm, sp(1) - spm, sp(2) - spm}
+        Dim spe0 As Double = Math.Sqrt(sd(0) ^ 2 + sd(1) ^ 2 + sd(2) ^ 2)
+        Dim tau As Double = 2 * G
+        Dim home As Double = 0
+        If IsYielded Then
+            Dim spei As Double = Math.Sqrt(3 / 2) * spe0 + 3 * G * dg
+            tau = 2 * G * (1 - 3 * G * dg / spei)
+            home = 6 * G * G * (dg / spei - 1 / (3 * G)) / (spe0 * spe0)
+        End If
+        For i = 0 To 2
+            For j = 0 To 2
+                Dn(i, j) = tau * (If(i = j, 1, 0) - 1 / 3) + home * sd(i) * sd(j) + K
+            Next
+        Next
+    End Sub
+
+    ''' <summary>
     ''' Call only after the step converges, or a non-converged trial becomes the committed state.
     ''' </summary>
     Overrides Sub update()
