@@ -1,6 +1,6 @@
 #!/usr/bin/env bash
 # Builds every part and runs every test under Mono (net48). Ends with one line: "N passed, N failed".
-# Parts in STRICT must build and pass; parts in APART do not compile yet: their error count is
+# Projects in STRICT_TESTS and STRICT_BUILD must build (and pass); parts in APART do not compile yet: their error count is
 # printed and the run goes on.
 set -uo pipefail
 cd "$(dirname "$0")"
@@ -11,11 +11,16 @@ STRICT_TESTS=(
   002_FEMengine/tests/FEMengine.Tests.vbproj
   libs.Tests/Libs.Tests.csproj
 )
+STRICT_BUILD=(stubs/*/*.csproj dxSectionTriangulator/*.csproj YieldPointLink/*.csproj)
 APART=(
   003_DEEPEX2014/src/App.vbproj
 )
 VBDIAG=../shared/vbdiag/vbdiag
 status=0; passed=0; failed=0
+for p in "${STRICT_BUILD[@]}"; do
+  echo "== build: $p"
+  dotnet build "$p" -nologo -v q -clp:ErrorsOnly || { status=1; failed=$((failed + 1)); }
+done
 for p in "${APART[@]}"; do
   echo "== not yet in the strict build: $p"
   # vbdiag skips compiling, so the projects that it references are built first

@@ -6,10 +6,6 @@ Namespace DEEPEX2014
 Partial Public Class FRM_3DAnchors
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' Working copies of the anchors being edited. The caller's list is written only when the
-    ''' dialog is confirmed, so a cancel leaves it as it was.
-    ''' </summary>
 
     ''' <summary>
     ''' Shows the dialog modally from inside the constructor. On confirm, the contents of A3 are

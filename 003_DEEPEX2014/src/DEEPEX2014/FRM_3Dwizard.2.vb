@@ -31,10 +31,6 @@ Partial Public Class FRM_3Dwizard
 
     End Sub
 
-    ''' <summary>
-    ''' Both spacing lists also start empty for each instance and are public, so other code can read
-    ''' or fill them.
-    ''' </summary>
 
 End Class
 End Namespace

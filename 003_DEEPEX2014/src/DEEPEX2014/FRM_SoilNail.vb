@@ -36,10 +36,6 @@ Partial Public Class FRM_SoilNail
     Private nSectionCur As Integer
     Private MyStage1 As Integer
     Private MySPindexNew As Integer
-    ''' <summary>
-    ''' The only Public field here, so code outside the class can read and set it directly. It is
-    ''' False until some code assigns it.
-    ''' </summary>
 
 End Class
 

@@ -23,10 +23,6 @@ Partial Public Class FRM_SummaryPage
 
     Private nWall As Integer = 0
 
-    ''' <summary>
-    ''' Declared with upper bound 27, so the array holds 28 slots, indexes 0 through 27. Every slot
-    ''' stays Nothing until a page is assigned to it.
-    ''' </summary>
 
 
 

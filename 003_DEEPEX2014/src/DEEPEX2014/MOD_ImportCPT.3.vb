@@ -10,9 +10,6 @@ Partial Module MOD_ImportCPT
         ''' Depth is positive downward from ground level, and negative values lie above ground.
         ''' </summary>
         Public WaterDepth As Double
-        ''' <summary>
-        ''' This value is passed unchanged to every point's ProcessDataPoint.
-        ''' </summary>
 
         ''' <summary>
         ''' These maxima and the minimum are set at the end of ProcessProperties and scale the qt

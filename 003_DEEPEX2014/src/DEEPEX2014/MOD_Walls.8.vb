@@ -410,16 +410,6 @@ Public Sub Vcapacity_PlainPileWall(ByRef MyN As Integer, ByRef MyW As Wall, ByRe
     'these functions assume a two-pile profile, one large pile and one smaller pile
 
     ''' <summary>
-    ''' Result structure containing intersection span information
-    ''' </summary>
-    Public Structure IntersectionSpanResult
-        ''' <summary>
-        ''' Set only when two or more distinct crossing points exist. OverlapDepths lines up index
-        ''' by index with IntersectionPoints, sorted by X.
-        ''' </summary>
-    End Structure
-
-    ''' <summary>
     ''' Calculate intersection span accounting for piles along entire span
     ''' </summary>
     ''' <param name="S">Main pile spacing (center to center)</param>

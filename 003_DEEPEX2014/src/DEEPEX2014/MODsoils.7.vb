@@ -8,10 +8,6 @@ Partial Module MODsoils
 #Region "Soil RockType Variables"
 #End Region
 
-    ''' <summary>
-    ''' Set while Kp_ButteeTable_OLD holds file number 201 open; later calls poll every 0.1 until it
-    ''' is cleared.
-    ''' </summary>
 
 
     Public Function Kp_ButteeTable_OLD(ByRef Bval As Double, ByRef Dval As Double, ByRef FRval As Double, ByRef IsRad As Boolean, ByRef GetToHorizontalB As Boolean) As Double

@@ -46,6 +46,14 @@ Partial Module ModMain
         End Try
     End Function
     ''' <summary>
+    ''' Reads the next line of file nFILE into e, with the CrLf that LineInput strips put back, and
+    ''' resets n to 0 so GetTextToCharNew scans the new line from its start.
+    ''' </summary>
+    Sub ReadFileLineAndResetN(ByRef e As String, ByRef nFILE As Integer, ByRef n As Integer)
+        e = LineInput(nFILE) & vbCrLf
+        n = 0
+    End Sub
+    ''' <summary>
     ''' Returns the text from Nstart up to, but not including, MyChar and moves Nstart past it. For
     ''' "AB,CD" with Nstart=0 and ',' it returns "AB" and Nstart becomes 3. When MyChar is absent
     ''' the negative length throws, so "" is returned and Nstart stays unchanged.

@@ -24,7 +24,6 @@ Partial Module Reports
 #Disable Warning BC42105 ' Function doesn't return a value on all code paths. Are you missing a Return statement?
 
 
-''' <exclude />
 
 
         ''' <summary>

@@ -3,10 +3,6 @@ Namespace DEEPEX2014
 Partial Public Class DeepMainElegant
     Inherits Form
 
-    ''' <summary>
-    ''' Ribbon controls for the friction and earth-pressure commands. Each handler writes the choice
-    ''' to the model, relabels its drop-down from Tag plus the method name, and redraws.
-    ''' </summary>
 
     ''' <summary>
     ''' Sets the wall friction type on every wall returned by GenerateWallListForSecondWall, then

@@ -2,10 +2,6 @@ Namespace DEEPEX2014
 Partial Public Class DeepMainElegant
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' Maps each design-section tab page to the form drawn on it. refreshViews looks up the
-    ''' selected tab here.
-    ''' </summary>
 
 
 

@@ -8,10 +8,6 @@ Partial Public Class FRM_Diagrams
     Inherits System.Windows.Forms.Form
 
 
-    ''' <summary>
-    ''' These are Shared, so the symbol and colour cycles carry on across every form instance and
-    ''' every redraw.
-    ''' </summary>
 
 
     Public Sub updateTypes()

@@ -12,11 +12,6 @@ Partial Public Class FRM_Helical
     Inherits System.Windows.Forms.Form
 
 
-    ''' <summary>
-    ''' Htemp holds the anchors being edited. Its index must match LST_Tiebacks, because every
-    ''' handler reads and writes Htemp(SelectedIndex). nPlate selects which plate of that anchor the
-    ''' plate fields edit.
-    ''' </summary>
     Private Sub TXT_eC_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TXT_Ec.Validated
         ' Clears any error left on this box by an earlier failed Validating.
         ErrorProvider1.SetError(sender, "")

@@ -10,9 +10,6 @@ Namespace DEEPEX2014
 Partial Public Class FRM_ModSupport
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' True widens the allowed angle range and skips the vertical-angle checks.
-    ''' </summary>
 
 
     Private Sub TXT_Lfree_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles TXT_Lfree.Validating

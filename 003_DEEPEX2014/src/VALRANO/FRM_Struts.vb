@@ -13,11 +13,6 @@ Partial Public Class FRM_Struts
 
 #Region "General Declarations"
 
-    ''' <summary>
-    ''' MyST1 holds the edited copy of each strut and is indexed by LST_Struts.SelectedIndex, so its
-    ''' order must match the list items. The Validating handlers compare typed values against
-    ''' Project3D.Struts, and the Validated handlers write into MyST1.
-    ''' </summary>
 
 
 #End Region

@@ -7,23 +7,7 @@ Partial Public Class FRM_TunnelInstance
     Inherits Form
 
 
-    ''' <summary>
-    ''' WithEvents lets other members attach to these controls with Handles clauses. Assigning a
-    ''' different control to one of these fields moves those handlers onto the new control.
-    ''' </summary>
-    ''' <summary>
-    ''' Keep the full type names on these fields. The file imports VisualStyleElement, whose nested
-    ''' types include Button and TextBox, so short names could bind to those classes instead of the
-    ''' controls.
-    ''' </summary>
-    ''' <summary>
-    ''' Both instances are created together with the form, so they exist before any handler runs.
-    ''' </summary>
 
-    ''' <summary>
-    ''' Inside this class the name Val means this field. Calling the Visual Basic Val conversion
-    ''' function here therefore needs its qualified name.
-    ''' </summary>
 
 
   

@@ -2,15 +2,7 @@ Namespace DEEPEX2014
 Partial Public Class FRM_WaleSections
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' One entry per wale. Every handler indexes it by LST_Wales.SelectedIndex, so the list order
-    ''' must match the list box order. With no selection the index is -1, and the guarded handlers
-    ''' skip the write.
-    ''' </summary>
 
-    ''' <summary>
-    ''' Working wale for drawing only. Its Index is reset to the current selection before each draw.
-    ''' </summary>
 
 
 

@@ -4,9 +4,6 @@ Partial Public Class FRM_Wall
 
 
 
-    ''' <summary>
-    ''' Indexed by LST.SelectedIndex, so its order must match the order of the items in LST.
-    ''' </summary>
 
     ''' <summary>
     ''' Tooltip texts of the soldier-pile gallery, captured before any items are removed. Its upper

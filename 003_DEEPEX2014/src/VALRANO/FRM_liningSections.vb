@@ -4,10 +4,6 @@ Namespace DEEPEX2014
 Partial Friend Class FRM_liningSections
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' Working list of sections edited by this window. LST shows the same items in the same order,
-    ''' and every handler maps LST.SelectedIndex straight onto an index here.
-    ''' </summary>
 
 
     Private Sub TXT_COR_BoltOpenV_Validated(sender As Object, e As EventArgs) Handles TXT_COR_BoltOpenV.Validated

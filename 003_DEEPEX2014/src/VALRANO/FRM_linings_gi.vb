@@ -5,14 +5,7 @@ Namespace DEEPEX2014
 Partial Public Class FRM_linings
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' Array of walls. The handlers read and write only the element at nLST.
-    ''' </summary>
 
-    ''' <summary>
-    ''' Index into MyW1 read by every handler here; it must point at an existing wall before any
-    ''' radio or combo event can fire.
-    ''' </summary>
 
 
 

@@ -3,9 +3,6 @@ Partial Module MOD_Buildings
 
 
     Partial Public Class BuildingWall
-        ''' <summary>
-        ''' Indexed by MyN in the drawing routines; an index beyond the end uses the last entry.
-        ''' </summary>
         '
         '
         'LOADS

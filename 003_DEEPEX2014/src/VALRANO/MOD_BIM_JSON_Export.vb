@@ -6,12 +6,6 @@ Partial Module MOD_BIM_JSON_Export
 
     Partial Public Class ExportDeepEX3DtoJSONBIM
 
-        ''' <summary>
-        ''' These are shared across calls, so profiles collected here accumulate until they are
-        ''' reassigned.
-        ''' </summary>
-        Private Shared WalerProfileContentStorage As StringBuilder
-        Private Shared TimberProfiles As Dictionary(Of String, Integer)
 
         ''' <summary>
         ''' Generates IFC content for a concrete waler with cut ends in the web plane only

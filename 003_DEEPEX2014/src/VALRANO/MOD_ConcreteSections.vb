@@ -3,12 +3,6 @@ Namespace DEEPEX2014
 Partial Module MOD_ConcreteSections
     Partial Public Class ConcreteSection
 
-        ''' <summary>
-        ''' Indexed 0 to nLtop, and RSbot likewise 0 to nLbot.
-        ''' </summary>
-        ''' <summary>
-        ''' These hold the highest layer index, not the count: 0 means one layer and 2 means three.
-        ''' </summary>
 
         ''' <summary>
         ''' Reads one section record from Txt, starting at nST, into S. Which fields are present

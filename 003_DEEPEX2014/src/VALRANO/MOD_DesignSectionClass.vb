@@ -7,14 +7,8 @@ Partial Module MOD_DesignSectionClass
     ''' </summary>
     ''' <remarks></remarks>
     Partial Public Class DesignSection
-        ''' <summary>
-        ''' Basic coordinate settings for the section
-        ''' </summary>
 
 
-        ''' <summary>
-        ''' Staging for left and right wall
-        ''' </summary>
 
         
 

@@ -15,10 +15,6 @@ Partial Module MOD_DrawDeepEX2D
 
     Partial Public Class DrawDeepEX2D
 
-        ''' <summary>
-        ''' This is an extra factor on the axial scale for type 7 FEM results. As a Shared Double it
-        ''' stays 0 until something assigns it.
-        ''' </summary>
 
 
         ''' <summary>

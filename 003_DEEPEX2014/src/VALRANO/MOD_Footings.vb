@@ -24,10 +24,6 @@ Partial Module MOD_Footings
         Public Const Shape_OCT As Integer = 4
         Public Const Shape_USER As Integer = 5
 
-        ''' <summary>
-        ''' The stage arrays (IsActive, z, P and the others) are indexed by stage number MyN.
-        ''' Footings_RecheckStages keeps their size in step with the design sections.
-        ''' </summary>
 
 
 

@@ -6,12 +6,6 @@ Namespace DEEPEX2014
             '----------------------
             'jack properties
             '----------------------
-            ''' <summary>
-            ''' Any value other than 1 is treated as hydraulic and uses Efluid.
-            ''' </summary>
-            ''' <summary>
-            ''' Multiplied by NumberOfHydraulicUnits (at least 1) to get the jack area.
-            ''' </summary>
             '----------------------
             'other properties
             '----------------------
@@ -21,9 +15,6 @@ Namespace DEEPEX2014
             '----------------------
             'new stuff - various
             '----------------------
-            ''' <summary>
-            ''' Each profile is a capacity-against-length curve, read at the strut's total length.
-            ''' </summary>
             '------------------------------------------------------------------------------
             '               M E M B E R    G E N E R A L     M E T H O D S 
             '------------------------------------------------------------------------------

@@ -7,18 +7,8 @@ Namespace DEEPEX2014
 Module MOD_InclinoViewer
 
     Partial Public Class Inclino
-        ''' <summary>
-        ''' Orientation in degrees; the A axis lies at 90° minus alpha from plan X and the B axis at
-        ''' -alpha.
-        ''' </summary>
-        ''' <summary>
-        ''' LAT and LON place the probe in map mode; X_Point and Y_Point place it on the site plan.
-        ''' </summary>
 
 
-        ''' <summary>
-        ''' Selects GenerateDeltasDifferentElevations over GenerateDeltas for every reading.
-        ''' </summary>
         Public Sub GenerateTimeGraphs()
             'generate delta vs. time graphs for each zone filled with columns
             If MyZones Is Nothing Then Exit Sub

@@ -29,10 +29,6 @@ Namespace DEEPEX2014
 
         Partial Public Class PileAnalysisCalculator
 
-            ''' <summary>
-            ''' Passed on to the basic stress point setup on every call, so it must be set before
-            ''' SetAllStressPointsNH_FEM3D runs.
-            ''' </summary>
 
             ''' <summary>
             ''' Sets up the stress points for index MyN and adjusts them in numbered steps whose

@@ -1,14 +1,6 @@
 Namespace DEEPEX2014
 Partial Module MOD_PyPile
     Partial Class PyPile
-        ''' <summary>
-        ''' Sections are appended in a fixed order: bare shaft, then grouted, then cased, then cased
-        ''' and grouted. Each section's id is its 1-based position in this list.
-        ''' </summary>
-        ''' <summary>
-        ''' These hold the grouted and cased spans along the pile. The has* flags are set to 1 only
-        ''' when that span exists and are never reset here.
-        ''' </summary>
 
         Public Sub linearPiles(ByRef section As Helical_Anchor, ByRef pile As Helical_Pile, ByRef MyI As ProjectInformation)
             Dim E As Double, A As Double, I As Double, Dp As Double

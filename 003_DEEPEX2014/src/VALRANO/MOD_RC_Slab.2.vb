@@ -633,14 +633,6 @@ Partial Module MOD_RC_Slab
     End Class
 
     Partial Public Class Slab_Reinforcement
-        ''' <summary>
-        ''' L1 and L5 are the end legs, L2 and L4 the crank rises whose sloped length is rise / cos
-        ''' 45, and L3 the middle run. L is the total bar length, and Points holds the two plotted
-        ''' ends.
-        ''' </summary>
-        ''' <summary>
-        ''' Spacing in section input units; doubled when straight and bent bars alternate.
-        ''' </summary>
     End Class
 
 End Module

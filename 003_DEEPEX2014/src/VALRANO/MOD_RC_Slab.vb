@@ -258,18 +258,9 @@ Namespace DEEPEX2014
 
         Partial Class Slab_RC
 
-            ''' <summary>
-            ''' A rectangular slab Lx by Ly with four corner points. It has five sections indexed by
-            ''' the Slab_Sec_ constants 0 to 4. Each load array has three entries, which the writer
-            ''' labels left, center and right.
-            ''' </summary>
 
 
 
-            ''' <summary>
-            ''' X_Edges takes the X_dir_ values 0 to 3 and Y_Edges the Y_dir_ values 4 to 7. The two
-            ''' ranges do not overlap, so one value also shows its direction.
-            ''' </summary>
 
 
             Public MyPoly As New classPolygonSlice

@@ -12,9 +12,6 @@ Imports DEEPEX2014.MOD_XmlResults
 Namespace DEEPEX2014
 Partial Module MOD_RCsolver_Calculations
     Partial Public Class RCsolver
-        ''' <summary>
-        ''' Used as the pad width of the area part in reinforcement option strings.
-        ''' </summary>
 
 #Region "Optimze a Concrete Section with minimum and maximum reinforcement spacing and RETURN True if a solution found"
         ''' <summary>

@@ -5,10 +5,6 @@ Imports DEEPEX2014.MOD_WallResults.FrictionResults
 Namespace DEEPEX2014
 Partial Module MOD_ResultsFile
     Partial Public Class ResultsFile
-        ''' <summary>
-        ''' Read by the catch path of WriteWallTableResultsToText to size the progress jump. The
-        ''' methods' locals of the same name do not write to it.
-        ''' </summary>
 
 
         ''' <summary>

@@ -11,10 +11,6 @@ Imports Newtonsoft.Json.Linq
 Namespace DEEPEX2014
 Partial Module MOD_SlopeStabl
     Partial Public Class SlopeSlice
-        ''' <summary>
-        ''' One slice of a trial slip surface. Suffix 1 or L means the Xs1 end and suffix 2 or R
-        ''' means the Xs2 end, as seen looking up slope.
-        ''' </summary>
         'Geometry
         Public Narm As Double 'length of normal for moment calculations
         Public Lt As Double 'length of slope top

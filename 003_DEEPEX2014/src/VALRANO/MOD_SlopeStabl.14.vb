@@ -21,14 +21,7 @@ Partial Module MOD_SlopeStabl
 
 
     Partial Public Class SoilNailFacing
-        ''' <summary>
-        ''' Arrays with one index are per stage, sized like IsActive. Arrays with two are (nail,
-        ''' stage), sharing the nail index of DS.SoilNails.
-        ''' </summary>
 
-        ''' <summary>
-        ''' Sh and Sv keep the spacings of the nail that governs each stage's span and nail moments.
-        ''' </summary>
 
 
 

@@ -13,10 +13,6 @@ Namespace DEEPEX2014
 Partial Module MOD_SlopeStabl
     Partial Public Class SlidingSurface
         Private SurfaceValidationMap As Dictionary(Of SurfaceLine, Boolean)
-        ''' <summary>
-        ''' The instance PSO methods draw from PSO_Random, while the Shared methods use Rnd, so
-        ''' seeding one does not affect the other.
-        ''' </summary>
 
         Public Shared Sub ForceExplorationOfBoundaries(ByRef TrialSurface As SurfaceLine, ByRef SL As SlopeSearch, iteration As Integer, maxIterations As Integer)
             Try

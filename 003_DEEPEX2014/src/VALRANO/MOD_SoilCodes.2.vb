@@ -1,16 +1,7 @@
 Namespace DEEPEX2014
 Partial Module MOD_SoilCodes
 
-    ''' <summary>
-    ''' These two values are also written as GeneralCodeMode by the AREMA presets: 21 for the
-    ''' factored set and 20 for ASD. Renumbering them changes those presets.
-    ''' </summary>
 
-    ''' <summary>
-    ''' Only the first and last ASD codes are named. The ASD preset loops over every value between
-    ''' them and sizes its case list from their difference, so moving either end changes the number
-    ''' of cases.
-    ''' </summary>
     ' InfoRef: RENVEVO_2010\Load_and_FS_Codes.vb
     Public Sub Set_BS_EC7_Standard_AndAccidental(ByRef S1 As General_SoilCode)
         ' Fills three cases, 0 to 2, so this argument is the highest case index rather than a

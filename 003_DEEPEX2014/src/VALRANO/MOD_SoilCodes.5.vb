@@ -9,16 +9,6 @@ Partial Module MOD_SoilCodes
 
     Partial Public Class GeneralCodeMode
 
-        ''' <summary>
-        ''' One preset design-code mode: structural code indices, the soil code it uses, member
-        ''' design setting and the safety factors passed to design sections and tiebacks. Fields not
-        ''' set by a preset keep their type defaults (0, False or Nothing).
-        ''' </summary>
-        ''' <summary>
-        ''' FS_GeoRecommend and FS_GeoDescribe are parallel arrays of equal length. They are only
-        ''' allocated when HasFS_GeoCustomRecommendations is set (case 4); otherwise they are
-        ''' Nothing.
-        ''' </summary>
 
         ''' <summary>
         ''' Fills GC with every preset. GC is ByRef because it is resized here, and the caller

@@ -3,14 +3,6 @@ Partial Module MOD_SubwayAlignment
 
     Partial Public Class SubwayOptionNodes
         ''' <summary>
-        ''' Holds one road-following path between two station candidates. The A and B indexes are
-        ''' positions in the StationList the option was built from.
-        ''' </summary>
-        ''' <summary>
-        ''' Code sets this to 0 when StationsConnectionCheck returned 1 (B passed as PT_IN, PT_OUT)
-        ''' and to 1 when it returned 2 (B's points swapped).
-        ''' </summary>
-        ''' <summary>
         ''' pointinCanA indexes RoadRef, PT_IN, PT_OUT and ST of candidate A together. pointinCanB
         ''' does the same for B.
         ''' </summary>

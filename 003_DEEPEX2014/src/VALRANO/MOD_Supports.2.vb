@@ -8,10 +8,6 @@ Imports DEEPEX2014.MOD_XmlResults
 Namespace DEEPEX2014
 Partial Module MOD_Supports
     Partial Class Support
-        ''' <summary>
-        ''' This function reads 8 as steel strips, 9 as geogrids and 10 as geotextiles, and Index
-        ''' picks the matching entry in P3.
-        ''' </summary>
 
 #Region "Equations"
 

@@ -12,10 +12,6 @@ Partial Module MOD_Supports
     Partial Public Class Support
 
 
-        ''' <summary>
-        ''' All per-stage arrays are indexed by stage number and are kept at the same upper bound by
-        ''' AddStage.
-        ''' </summary>
 
         ''' <summary>
         ''' Extends every per-stage array to upper bound MyN and fills slot MyN from stage MyN - 1.

@@ -4,10 +4,6 @@ Partial Module MOD_TiltMeter
 
     Partial Public Class SensorCollection
 
-        ''' <summary>
-        ''' Passed on to processed series elsewhere; extensometer pair series take their marker and
-        ''' colour from the channel instead.
-        ''' </summary>
 
         ''' <summary>
         ''' For each channel, finds the lowest and highest VALUE and DELTA across all readings. Each

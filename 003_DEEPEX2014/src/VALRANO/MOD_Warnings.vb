@@ -2,26 +2,6 @@ Namespace DEEPEX2014
 Partial Module MOD_Warnings
 
     Partial Class Warning
-        ''' <summary>
-        ''' Selects the fix applied in FollowAction.
-        ''' </summary>
-        ''' <summary>
-        ''' Recommended value as text. Numeric cases parse it with CDbl or CInt.
-        ''' </summary>
-        ''' <summary>
-        ''' A negative value makes the staging cases apply to every wall. Cases that index MyWall
-        ''' directly need it to be &gt;= 0.
-        ''' </summary>
-        ''' <summary>
-        ''' Meaning depends on BaseID: a layer in SL, a tieback in TB, a support in
-        ''' DS(DSindex).Supports, or an entry of WallElements.
-        ''' </summary>
-        ''' <summary>
-        ''' The staging cases write only this stage, except cases 98 and 99, which write all stages.
-        ''' </summary>
-        ''' <summary>
-        ''' FollowAction sets this only in the cases that apply a value.
-        ''' </summary>
 
         ''' <summary>
         ''' Applies the recommended fix for warning W, chosen by W.BaseID, and opens the matching

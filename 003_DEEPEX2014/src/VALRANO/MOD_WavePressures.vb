@@ -5,10 +5,6 @@ Imports System.IO
 Namespace DEEPEX2014
 Partial Module MOD_WavePressures
     Partial Public Class WaveAnalysisSettings
-        ''' <summary>
-        ''' Plain fields with no range checks. ReadXML only overwrites fields whose element is
-        ''' present, so a reused object keeps its old values for anything a later file omits.
-        ''' </summary>
 
 
         'Wave height inputs informed by TAW 1990 (adapted from figure 3.6)

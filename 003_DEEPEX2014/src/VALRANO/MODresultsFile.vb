@@ -8,11 +8,6 @@ Partial Public Class ResultsFile
 
 
 #Region ""
-    ''' <summary>
-    ''' When True, each wall block is wrapped in START/END lines and stage counts are labelled. When
-    ''' False, a bare count line is written. ReadStageResultsDS reads by position in the False
-    ''' layout.
-    ''' </summary>
     Public Overloads Sub ReadSlabSectionEnvelopes(
                               ByRef SL() As ConcreteSection,
                               ByRef nC As Integer, ByRef e As String, ByRef d As String,

@@ -1,14 +1,6 @@
 Namespace DEEPEX2014
 Partial Module MODsoils
     Partial Public Class Soil
-        ''' <summary>
-        ''' Each catalogue case stores its own number here, so after a matched preset it equals
-        ''' MyKnownSoilType. SetSoilToOrganicClay does not change it.
-        ''' </summary>
-        ''' <summary>
-        ''' No preset in this class sets it. GetAnisotropicFactorEllipse takes the ratio as an
-        ''' argument rather than reading this field.
-        ''' </summary>
 
         ''' <summary>
         ''' Overwrites this layer with the preset chosen by MyKnownSoilType, scaled through the

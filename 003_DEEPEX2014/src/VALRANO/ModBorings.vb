@@ -15,10 +15,6 @@ Namespace DEEPEX2014
 
         Partial Public Class SurfaceLine
 
-            ''' <summary>
-            ''' A polyline of the section (PT) with its own property table; lookups read Property1
-            ''' at index MyN.
-            ''' </summary>
 
             ''' <summary>
             ''' Rebuilds Btemp's layers at X. LayerLines(0) is the surface, and each later line

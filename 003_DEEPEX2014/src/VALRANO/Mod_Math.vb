@@ -68,6 +68,98 @@ Partial Module Mod_Math
         Return valok
     End Function
     ''' <summary>
+    ''' Y at x on the line through (X1, Y1) and (X2, Y2); extrapolates outside the two points.
+    ''' </summary>
+    Function Find_VALinBetweenX(ByVal x As Double, ByVal X1 As Double, ByVal Y1 As Double, ByVal X2 As Double, ByVal Y2 As Double) As Double
+        If X2 = X1 Then Return Y1
+        Return Y1 + (x - X1) * (Y2 - Y1) / (X2 - X1)
+    End Function
+    ''' <summary>
+    ''' Forward sibling of Find_VALatX_Reverse: walks the X-Y polyline from segment StartI1 (0 when
+    ''' negative) and interpolates Y at Xi1 in the first segment containing it; the earlier segments
+    ''' are tried after. StartI1 is left at the segment found (-1 with no match, VAL = 0).
+    ''' </summary>
+    Function Find_VALatX(ByRef X() As Double, ByRef Y() As Double, ByRef Xi1 As Double, ByRef VAL As Double, ByRef StartI1 As Integer) As Boolean
+        Dim i, k, nV, iStart As Integer
+        VAL = 0.0#
+        If X Is Nothing OrElse Y Is Nothing Then StartI1 = -1 : Return False
+        nV = Math.Min(X.GetUpperBound(0), Y.GetUpperBound(0))
+        iStart = Math.Max(StartI1, 0)
+        If nV = 0 AndAlso Xi1 = X(0) Then VAL = Y(0) : StartI1 = 0 : Return True
+        For k = 0 To nV - 1
+            i = (iStart + k) Mod nV
+            If X(i) <> X(i + 1) Then
+                If Xi1 >= Math.Min(X(i), X(i + 1)) And Xi1 <= Math.Max(X(i), X(i + 1)) Then
+                    VAL = Find_VALinBetweenX(Xi1, X(i), Y(i), X(i + 1), Y(i + 1))
+                    StartI1 = i
+                    Return True
+                End If
+            ElseIf Xi1 = X(i) Then
+                ' Vertical step at Xi1: the value larger in magnitude wins, as in the reverse search.
+                VAL = If(Math.Abs(Y(i)) >= Math.Abs(Y(i + 1)), Y(i), Y(i + 1))
+                StartI1 = i
+                Return True
+            End If
+        Next
+        StartI1 = -1
+        Return False
+    End Function
+    ''' <summary>Find_VALatX on column N of a table Y(point, N).</summary>
+    Function Find_VALatX(ByRef X() As Double, ByRef Y(,) As Double, ByVal N As Integer, ByRef Xi1 As Double, ByRef VAL As Double, ByRef StartI1 As Integer) As Boolean
+        If Y Is Nothing Then VAL = 0.0# : StartI1 = -1 : Return False
+        Dim Yn(Y.GetUpperBound(0)) As Double
+        For i As Integer = 0 To Y.GetUpperBound(0) : Yn(i) = Y(i, N) : Next
+        Return Find_VALatX(X, Yn, Xi1, VAL, StartI1)
+    End Function
+    ''' <summary>Find_VALatX on a polyline of points.</summary>
+    Function Find_VALatX(ByVal PTS As IEnumerable(Of Dpoint), ByVal Xi1 As Double, ByRef VAL As Double, Optional ByRef StartI1 As Integer = 0) As Boolean
+        If PTS Is Nothing Then VAL = 0.0# : StartI1 = -1 : Return False
+        Dim X() As Double = PTS.Select(Function(p) p.X).ToArray(), Y() As Double = PTS.Select(Function(p) p.Y).ToArray()
+        Return Find_VALatX(X, Y, Xi1, VAL, StartI1)
+    End Function
+    Function Find_VALatX(ByVal PTS As IEnumerable(Of PointF), ByVal Xi1 As Double, ByRef VAL As Double, Optional ByRef StartI1 As Integer = 0) As Boolean
+        If PTS Is Nothing Then VAL = 0.0# : StartI1 = -1 : Return False
+        Dim X() As Double = PTS.Select(Function(p) CDbl(p.X)).ToArray(), Y() As Double = PTS.Select(Function(p) CDbl(p.Y)).ToArray()
+        Return Find_VALatX(X, Y, Xi1, VAL, StartI1)
+    End Function
+    ''' <summary>
+    ''' True when segment (x1, y1)-(x2, y2) meets segment (x3, y3)-(x4, y4), ends included; the crossing
+    ''' goes to Xint, Yint. Parallel segments give False.
+    ''' </summary>
+    Function LineSegmentsIntesect(ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double, ByVal x3 As Double, ByVal y3 As Double, ByVal x4 As Double, ByVal y4 As Double, ByRef Xint As Double, ByRef Yint As Double) As Boolean
+        Dim d As Double = (x2 - x1) * (y4 - y3) - (y2 - y1) * (x4 - x3)
+        If d = 0.0# Then Return False
+        Dim t As Double = ((x3 - x1) * (y4 - y3) - (y3 - y1) * (x4 - x3)) / d
+        Dim u As Double = ((x3 - x1) * (y2 - y1) - (y3 - y1) * (x2 - x1)) / d
+        Const eps As Double = 0.000000001
+        If t < -eps Or t > 1 + eps Or u < -eps Or u > 1 + eps Then Return False
+        Xint = x1 + t * (x2 - x1)
+        Yint = y1 + t * (y2 - y1)
+        Return True
+    End Function
+    Function LineSegmentsIntesect(ByVal P1 As Dpoint, ByVal P2 As Dpoint, ByVal P3 As Dpoint, ByVal P4 As Dpoint, ByRef Xint As Double, ByRef Yint As Double) As Boolean
+        Return LineSegmentsIntesect(P1.X, P1.Y, P2.X, P2.Y, P3.X, P3.Y, P4.X, P4.Y, Xint, Yint)
+    End Function
+    ''' <summary>Plan (X, Y) crossing of N1-N2 with N3-N4; Z of Nint is taken along N1-N2.</summary>
+    Function LineSegmentsIntesect(ByVal N1 As MOD_NodeClass.NODE, ByVal N2 As MOD_NodeClass.NODE, ByVal N3 As MOD_NodeClass.NODE, ByVal N4 As MOD_NodeClass.NODE, ByRef Nint As MOD_NodeClass.NODE) As Boolean
+        Dim xi, yi As Double
+        If Not LineSegmentsIntesect(N1.X, N1.Y, N2.X, N2.Y, N3.X, N3.Y, N4.X, N4.Y, xi, yi) Then Return False
+        If Nint Is Nothing Then Nint = New MOD_NodeClass.NODE(False)
+        Nint.X = xi : Nint.Y = yi
+        Dim L As Double = Math.Sqrt((N2.X - N1.X) ^ 2 + (N2.Y - N1.Y) ^ 2)
+        Nint.Z = If(L = 0.0#, N1.Z, N1.Z + (N2.Z - N1.Z) * Math.Sqrt((xi - N1.X) ^ 2 + (yi - N1.Y) ^ 2) / L)
+        Return True
+    End Function
+    Function LineSegmentsIntesect(ByVal N1 As MOD_RC_Slab.Node3D, ByVal N2 As MOD_RC_Slab.Node3D, ByVal N3 As MOD_RC_Slab.Node3D, ByVal N4 As MOD_RC_Slab.Node3D, ByRef Nint As MOD_RC_Slab.Node3D) As Boolean
+        Dim xi, yi As Double
+        If Not LineSegmentsIntesect(N1.X, N1.Y, N2.X, N2.Y, N3.X, N3.Y, N4.X, N4.Y, xi, yi) Then Return False
+        If Nint Is Nothing Then Nint = New MOD_RC_Slab.Node3D()
+        Nint.X = xi : Nint.Y = yi
+        Dim L As Double = Math.Sqrt((N2.X - N1.X) ^ 2 + (N2.Y - N1.Y) ^ 2)
+        Nint.Z = If(L = 0.0#, N1.Z, N1.Z + (N2.Z - N1.Z) * Math.Sqrt((xi - N1.X) ^ 2 + (yi - N1.Y) ^ 2) / L)
+        Return True
+    End Function
+    ''' <summary>
     ''' Point at distance L from N1 toward N2, using L/Lt as the fraction; Lt is the plan distance
     ''' while Z is interpolated with the same fraction. Example: Lt = 10, L = 2.5 gives the point a
     ''' quarter of the way. ExamineLimits False allows extrapolation past either end.

@@ -5,17 +5,9 @@ Namespace DEEPEX2014
 Partial Module MOD_RCsolver_Calculations
     Partial Public Class RCsolver
 
-        ''' <summary>
-        ''' This is the index into MOD_Concrete.ConcreteCodes used when placing column shear
-        ''' reinforcement.
-        ''' </summary>
 
 #Region "Columns Reinforcement"
 
-        ''' <summary>
-        ''' These are the calculation-text buffers for the top and bottom sections. Each design
-        ''' routine rebuilds them from the start.
-        ''' </summary>
 
         ''' <summary>
         ''' This appends the provided longitudinal bars to the text and the report. It re-sets bars

@@ -19,9 +19,6 @@ Partial Module Reports
 
     Partial Public Class SubReport
 
-        ''' <summary>
-        ''' Horizontal pixel amount used in the high-res layout to pull graph B left.
-        ''' </summary>
 
         Public Shared Function InsertInclinometerElevationGraph_LOWRES(ByVal myI As Inclino, ByRef Type As Int32, ByRef MyIndex As Int32, ByRef DrawDate As Date, ByRef MyS As Saite) As DevExpress.XtraReports.UI.XtraReport
 

@@ -10,11 +10,6 @@ Imports TopoMarkMapProjections
 Namespace DEEPEX2014
 Partial Module Reports
     Partial Public Class ReportContent
-        ''' <summary>
-        ''' Outer key: the file name passed to loadFile. Inner key: the bracketed label. This must
-        ''' be assigned before loadFile runs; otherwise the call throws inside the Try and nothing
-        ''' is loaded.
-        ''' </summary>
 
         Private Shared Sub loadFile(ByRef fileName As String)
             ' fileDir is joined without a separator, so it must end with a path separator.

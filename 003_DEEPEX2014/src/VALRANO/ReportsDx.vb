@@ -7,9 +7,6 @@ Imports System.Drawing.Printing
 Namespace DEEPEX2014
 Partial Module Reports
     Partial Class SubReport
-        ''' <summary>
-        ''' Font for table titles
-        ''' </summary>
 
 
 #Region "SINGLE DESIGN STAGES"

@@ -1,7 +1,7 @@
 Imports DEEPEX2014.calnotoCad
 Namespace DEEPEX2014.CalnotoCad
 
-Class classDrawingUI
+Public Class classDrawingUI
 
   Inherits baseclassDrawingUI
 

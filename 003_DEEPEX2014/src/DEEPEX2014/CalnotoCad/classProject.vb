@@ -1,5 +1,5 @@
 Namespace DEEPEX2014.CalnotoCad
-Friend Class classProject
+Public Class classProject
     Inherits baseClassProject
     Friend Const VIEW_TYPE_SIDE As Integer = 0
     Friend Const VIEW_TYPE_TOP As Integer = 1

@@ -1,0 +1,9 @@
+' Colour numbers of the drawing (the AutoCAD colour index) that callers name.
+Namespace DEEPEX2014.CalnotoCad
+Public Enum eCADColors
+    yellow = 2
+    green = 3
+    cyan = 4
+    Lightgray = 9
+End Enum
+End Namespace

@@ -1,0 +1,2511 @@
+' Generated from the declarations of the designer parts (Friend WithEvents X As T): each control is created,
+' named, captioned from its name and placed in the container declared before it. Handles clauses wire the events.
+Namespace DEEPEX2014
+Partial Class DeepMainElegant
+
+    <System.Diagnostics.DebuggerStepThrough()>
+    Private Sub InitializeComponent()
+        Me.SuspendLayout()
+        InitializeComponentPart1()
+        InitializeComponentPart2()
+        InitializeComponentPart3()
+        InitializeComponentPart4()
+        InitializeComponentPart5()
+        InitializeComponentPart6()
+        InitializeComponentPart7()
+        InitializeComponentPart8()
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(1280, 800)
+        Me.Name = "DeepMainElegant"
+        Me.Text = "DeepMainElegant"
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+    End Sub
+
+    Private Sub InitializeComponentPart1()
+        Me.Ribbon1 = New Elegant.Ui.Ribbon() With {.Name = "Ribbon1"}
+        Me.RibbonTabPage6 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage6", .Text = "RibbonTabPage6"}
+        Me.RibbonTabPage1 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage1", .Text = "RibbonTabPage1"}
+        Me.panelInfo = New Elegant.Ui.RibbonGroup() With {.Name = "panelInfo", .Text = "panelInfo"}
+        Me.RibbonTabPage2 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage2", .Text = "RibbonTabPage2"}
+        Me.RibbonTabPage5 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage5", .Text = "RibbonTabPage5"}
+        Me.formFrameSkinner = New Elegant.Ui.FormFrameSkinner() With {.Name = "formFrameSkinner", .Form = Me}
+        Me.RibbonGroupPanel19 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel19", .Text = "RibbonGroupPanel19"}
+        Me.RibbonGroupPanel32 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel32", .Text = "RibbonGroupPanel32"}
+        Me.RibbonGroupPanel1 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel1", .Text = "RibbonGroupPanel1"}
+        Me.RibbonTabPage7 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage7", .Text = "RibbonTabPage7"}
+        Me.RibbonTabPage9 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage9", .Text = "RibbonTabPage9"}
+        Me.RibbonTabPage10 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage10", .Text = "RibbonTabPage10"}
+        Me.RibbonTabPage11 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage11", .Text = "RibbonTabPage11"}
+        Me.RibbonTabPage12 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage12", .Text = "RibbonTabPage12"}
+        Me.RibbonTabPage13 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage13", .Text = "RibbonTabPage13"}
+        Me.btnProjectInfo = New Elegant.Ui.Button() With {.Name = "btnProjectInfo", .Text = "ProjectInfo"}
+        Me.BTN_MoveModel = New Elegant.Ui.Button() With {.Name = "BTN_MoveModel", .Text = "MoveModel"}
+        Me.btnDesignSectionInfo = New Elegant.Ui.Button() With {.Name = "btnDesignSectionInfo", .Text = "DesignSectionInfo"}
+        Me.btnEditSection = New Elegant.Ui.Button() With {.Name = "btnEditSection", .Text = "EditSection"}
+        Me.RibbonGroup_ACT = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_ACT", .Text = "ACT"}
+        Me.RibbonGroup7 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup7", .Text = "RibbonGroup7"}
+        Me.btnDesignSectionView = New Elegant.Ui.Button() With {.Name = "btnDesignSectionView", .Text = "DesignSectionView"}
+        Me.btnDesignSectionAdd = New Elegant.Ui.Button() With {.Name = "btnDesignSectionAdd", .Text = "DesignSectionAdd"}
+        Me.btnDeleteSection = New Elegant.Ui.Button() With {.Name = "btnDeleteSection", .Text = "DeleteSection"}
+        Me.RibbonGroup8 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup8", .Text = "RibbonGroup8"}
+        Me.RibbonGroup9 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup9", .Text = "RibbonGroup9"}
+        Me.RibbonGroup13 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup13", .Text = "RibbonGroup13"}
+        Me.Label18 = New Elegant.Ui.Label() With {.Name = "Label18", .Text = "Label18"}
+        Me.btnSettings = New Elegant.Ui.Button() With {.Name = "btnSettings", .Text = "Settings"}
+        Me.RBTN_Activate = New Elegant.Ui.Button() With {.Name = "RBTN_Activate", .Text = "Activate"}
+        Me.Button1 = New Elegant.Ui.Button() With {.Name = "Button1", .Text = "Button1"}
+        Me.RibbonGroupPanel7 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel7", .Text = "RibbonGroupPanel7"}
+        Me.RibbonGroupPanel17 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel17", .Text = "RibbonGroupPanel17"}
+        Me.RibbonGroup16 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup16", .Text = "RibbonGroup16"}
+        Me.RibbonGroupPanel16 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel16", .Text = "RibbonGroupPanel16"}
+        Me.RibbonGroupPanel18 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel18", .Text = "RibbonGroupPanel18"}
+        Me.RibbonGroupPanel25 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel25", .Text = "RibbonGroupPanel25"}
+        Me.RBTN_StatisticalSoilParam = New Elegant.Ui.Button() With {.Name = "RBTN_StatisticalSoilParam", .Text = "StatisticalSoilParam"}
+        Me.CHK_UseSoilBond = New Elegant.Ui.CheckBox() With {.Name = "CHK_UseSoilBond", .Text = "UseSoilBond"}
+        Me.RibbonGroupPanel_EQ1 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel_EQ1", .Text = "EQ1"}
+        Me.CHK_UseSeismic = New Elegant.Ui.CheckBox() With {.Name = "CHK_UseSeismic", .Text = "UseSeismic"}
+        Me.RibbonGroupPanel_EQ2 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel_EQ2", .Text = "EQ2"}
+        Me.RibbonGroupPanel_EQ3 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel_EQ3", .Text = "EQ3"}
+        Me.RibbonGroupPanel_EQ4 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel_EQ4", .Text = "EQ4"}
+        Me.Label4 = New Elegant.Ui.Label() With {.Name = "Label4", .Text = "Label4"}
+        Me.Label7 = New Elegant.Ui.Label() With {.Name = "Label7", .Text = "Label7"}
+        Me.Label5 = New Elegant.Ui.Label() With {.Name = "Label5", .Text = "Label5"}
+        Me.Label6 = New Elegant.Ui.Label() With {.Name = "Label6", .Text = "Label6"}
+        Me.RibbonDrop_EQ_Method = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_EQ_Method", .Text = "EQ Method"}
+        Me.RibbonButton6 = New Elegant.Ui.ToggleButton() With {.Name = "RibbonButton6", .Text = "RibbonButton6"}
+        Me.CHK_EQ_FromHexc = New Elegant.Ui.CheckBox() With {.Name = "CHK_EQ_FromHexc", .Text = "EQ FromHexc"}
+        Me.RTXT_EQ_B = New Elegant.Ui.TextBox() With {.Name = "RTXT_EQ_B"}
+        Me.RBTN_EQ_PAR_Water = New Elegant.Ui.DropDown() With {.Name = "RBTN_EQ_PAR_Water", .Text = "EQ PAR Water"}
+        Me.RBTN_EQ_EditParatie = New Elegant.Ui.Button() With {.Name = "RBTN_EQ_EditParatie", .Text = "EQ EditParatie"}
+        Me.RibbonGroup28 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup28", .Text = "RibbonGroup28"}
+        Me.RibbonGroup29 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup29", .Text = "RibbonGroup29"}
+        Me.RibbonGroup30 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup30", .Text = "RibbonGroup30"}
+        Me.RibbonGroupPanel_WallFriction = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel_WallFriction", .Text = "WallFriction"}
+        Me.RibbonGroup_Conventional_Methods = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_Conventional_Methods", .Text = "Conventional Methods"}
+        Me.RibbonGroupPanel24 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel24", .Text = "RibbonGroupPanel24"}
+        Me.TXT_DeltaZ = New Elegant.Ui.TextBox() With {.Name = "TXT_DeltaZ"}
+        Me.LabelDummy6 = New Elegant.Ui.Label() With {.Name = "LabelDummy6", .Text = "LabelDummy6"}
+        Me.Label10 = New Elegant.Ui.Label() With {.Name = "Label10", .Text = "Label10"}
+        Me.Label15 = New Elegant.Ui.Label() With {.Name = "Label15", .Text = "Label15"}
+        Me.Separator5 = New Elegant.Ui.Separator() With {.Name = "Separator5"}
+        Me.RibbonDrop_Wall1_D = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_Wall1_D", .Text = "Wall1 D"}
+        Me.RibbonDrop_Drive_FrictionMode = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_Drive_FrictionMode", .Text = "Drive FrictionMode"}
+        Me.RibbonDrop_RES_FrictionMode = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_RES_FrictionMode", .Text = "RES FrictionMode"}
+        Me.RTXT_Wall1_D = New Elegant.Ui.TextBox() With {.Name = "RTXT_Wall1_D"}
+        Me.Separator4 = New Elegant.Ui.Separator() With {.Name = "Separator4"}
+        Me.RibbonDrop_Wall2_D = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_Wall2_D", .Text = "Wall2 D"}
+        Me.RibbonDrop_Drive_FrictionMode2 = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_Drive_FrictionMode2", .Text = "Drive FrictionMode2"}
+        Me.RibbonDrop_RES_FrictionMode2 = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_RES_FrictionMode2", .Text = "RES FrictionMode2"}
+        Me.RTXT_Wall2_D = New Elegant.Ui.TextBox() With {.Name = "RTXT_Wall2_D"}
+        Me.RibbonDrop_SupportModel = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_SupportModel", .Text = "SupportModel"}
+        Me.RibbonDropDown_Cantilever = New Elegant.Ui.DropDown() With {.Name = "RibbonDropDown_Cantilever", .Text = "Down Cantilever"}
+        Me.RBTN_StageMethods = New Elegant.Ui.Button() With {.Name = "RBTN_StageMethods", .Text = "StageMethods"}
+        Me.RibbonGroup_Results_Stability = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_Results_Stability", .Text = "Results Stability"}
+        Me.RBTN_Results_WallFS = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_WallFS", .Text = "Results WallFS"}
+        Me.RBTN_Results_Global = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Global", .Text = "Results Global"}
+        Me.RBTN_Results_GlobalContours = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_GlobalContours", .Text = "Results GlobalContours"}
+        Me.RBTN_Results_GlobalSlices = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_GlobalSlices", .Text = "Results GlobalSlices"}
+        Me.RBTN_Results_Moment = New Elegant.Ui.RibbonGroup() With {.Name = "RBTN_Results_Moment", .Text = "Results Moment"}
+        Me.RBTN_Results_WallM = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_WallM", .Text = "Results WallM"}
+        Me.RBTN_Results_Shear = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Shear", .Text = "Results Shear"}
+        Me.RBTN_Results_Displacement = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Displacement", .Text = "Results Displacement"}
+        Me.RBTN_Results_SupportR = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_SupportR", .Text = "Results SupportR"}
+        Me.RibbonGroup36 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup36", .Text = "RibbonGroup36"}
+        Me.RBTN_Results_Sht_Wall = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Sht_Wall", .Text = "Results Sht Wall"}
+        Me.RBTN_Results_Svt_Wall = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Svt_Wall", .Text = "Results Svt Wall"}
+        Me.RBTN_Results_Sve_Wall = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Sve_Wall", .Text = "Results Sve Wall"}
+        Me.RBTN_Results_q = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_q", .Text = "Results q"}
+        Me.RBTN_Results_EQ = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_EQ", .Text = "Results EQ"}
+        Me.RBTN_Results_Uwall = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Uwall", .Text = "Results Uwall"}
+        Me.RibbonGroup_Results_SoilMass = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_Results_SoilMass", .Text = "Results SoilMass"}
+        Me.RBTN_Results_Ucontours = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Ucontours", .Text = "Results Ucontours"}
+        Me.RBTN_Results_Whead = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Whead", .Text = "Results Whead"}
+        Me.RBTN_Results_WaterGrid = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_WaterGrid", .Text = "Results WaterGrid"}
+        Me.RBTN_Results_UpliftFS = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_UpliftFS", .Text = "Results UpliftFS"}
+        Me.RBTN_Results_SVTcontours = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_SVTcontours", .Text = "Results SVTcontours"}
+        Me.RBTN_Results_SveContours = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_SveContours", .Text = "Results SveContours"}
+        Me.RibbonGroup38 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup38", .Text = "RibbonGroup38"}
+        Me.RBTN_Results_ShowMinMax = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_ShowMinMax", .Text = "Results ShowMinMax"}
+        Me.RBTN_Results_Envelope = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Envelope", .Text = "Results Envelope"}
+        Me.RibbonGroup44 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup44", .Text = "RibbonGroup44"}
+        Me.RibbonGroup45 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup45", .Text = "RibbonGroup45"}
+        Me.RBTN_ShowWarnings = New Elegant.Ui.Button() With {.Name = "RBTN_ShowWarnings", .Text = "ShowWarnings"}
+        Me.RBTN_ShowSummaryALL = New Elegant.Ui.Button() With {.Name = "RBTN_ShowSummaryALL", .Text = "ShowSummaryALL"}
+        Me.RBTN_ShowSummary = New Elegant.Ui.Button() With {.Name = "RBTN_ShowSummary", .Text = "ShowSummary"}
+        Me.RibbonGroup46 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup46", .Text = "RibbonGroup46"}
+        Me.RBTN_Print_Screen = New Elegant.Ui.Button() With {.Name = "RBTN_Print_Screen", .Text = "Print Screen"}
+        Me.RibbonGroupBefRawData = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupBefRawData", .Text = "BefRawData"}
+        Me.RBTN_PAR_ShowInput = New Elegant.Ui.Button() With {.Name = "RBTN_PAR_ShowInput", .Text = "PAR ShowInput"}
+        Me.RBTN_PAR_ShowOutput = New Elegant.Ui.Button() With {.Name = "RBTN_PAR_ShowOutput", .Text = "PAR ShowOutput"}
+        Me.RBTN_PAR_ShowXYE = New Elegant.Ui.Button() With {.Name = "RBTN_PAR_ShowXYE", .Text = "PAR ShowXYE"}
+        Me.CHK_Paratie_CopyToDirectory = New Elegant.Ui.CheckBox() With {.Name = "CHK_Paratie_CopyToDirectory", .Text = "Paratie CopyToDirectory"}
+        Me.RibbonGroup_Conventional_WallEmbed = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_Conventional_WallEmbed", .Text = "Conventional WallEmbed"}
+        Me.RibbonGroup_Paratie_Zcut = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_Paratie_Zcut", .Text = "Paratie Zcut"}
+        Me.RibbonGroup_Conventional_Basal = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_Conventional_Basal", .Text = "Conventional Basal"}
+        Me.RibbonGroup53 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup53", .Text = "RibbonGroup53"}
+        Me.CHK_UseZcut = New Elegant.Ui.CheckBox() With {.Name = "CHK_UseZcut", .Text = "UseZcut"}
+        Me.TXT_Zcut = New Elegant.Ui.TextBox() With {.Name = "TXT_Zcut"}
+        Me.RibbonGroup54 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup54", .Text = "RibbonGroup54"}
+        Me.RibbonGroup55 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup55", .Text = "RibbonGroup55"}
+        Me.RibbonGroup56 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup56", .Text = "RibbonGroup56"}
+        Me.RibbonGroup_Conventional_OptimizeToe = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_Conventional_OptimizeToe", .Text = "Conventional OptimizeToe"}
+        Me.RibbonGroup58 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup58", .Text = "RibbonGroup58"}
+        Me.RibbonGroup59 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup59", .Text = "RibbonGroup59"}
+        Me.RibbonGroup60 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup60", .Text = "RibbonGroup60"}
+        Me.RibbonDrop_SteelCode_Allow = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_SteelCode_Allow", .Text = "SteelCode Allow"}
+        Me.RDROP_STR_Standard = New Elegant.Ui.DropDown() With {.Name = "RDROP_STR_Standard", .Text = "RDROP STR Standard"}
+        Me.RBTN_CONC_Code = New Elegant.Ui.DropDown() With {.Name = "RBTN_CONC_Code", .Text = "CONC Code"}
+        Me.CHK_Use_WallFS = New Elegant.Ui.CheckBox() With {.Name = "CHK_Use_WallFS", .Text = "Use WallFS"}
+        Me.CHK_IncludeAxial = New Elegant.Ui.CheckBox() With {.Name = "CHK_IncludeAxial", .Text = "IncludeAxial"}
+        Me.RTXT_Wall_STR_FS = New Elegant.Ui.TextBox() With {.Name = "RTXT_Wall_STR_FS"}
+        Me.RBTN_OptimizeOptions = New Elegant.Ui.Button() With {.Name = "RBTN_OptimizeOptions", .Text = "OptimizeOptions"}
+        Me.CHK_Optimize_Supports = New Elegant.Ui.CheckBox() With {.Name = "CHK_Optimize_Supports", .Text = "Optimize Supports"}
+        Me.CHK_Optimize_Wall = New Elegant.Ui.CheckBox() With {.Name = "CHK_Optimize_Wall", .Text = "Optimize Wall"}
+        Me.CHK_Toe_AutoDesign = New Elegant.Ui.CheckBox() With {.Name = "CHK_Toe_AutoDesign", .Text = "Toe AutoDesign"}
+        Me.TXT_ToeMinFS = New Elegant.Ui.TextBox() With {.Name = "TXT_ToeMinFS"}
+        Me.RTXT_TOE_DL = New Elegant.Ui.TextBox() With {.Name = "RTXT_TOE_DL"}
+        Me.RibbonGroup61 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup61", .Text = "RibbonGroup61"}
+        Me.btnGRID = New Elegant.Ui.ToggleButton() With {.Name = "btnGRID", .Text = "GRID"}
+        Me.btnAxesOnOff = New Elegant.Ui.ToggleButton() With {.Name = "btnAxesOnOff", .Text = "AxesOnOff"}
+        Me.btnSNAP = New Elegant.Ui.ToggleButton() With {.Name = "btnSNAP", .Text = "SNAP"}
+        Me.btnSnapOption = New Elegant.Ui.Button() With {.Name = "btnSnapOption", .Text = "SnapOption"}
+        Me.RibbonGroup62 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup62", .Text = "RibbonGroup62"}
+        Me.ToolBarButton45N = New Elegant.Ui.Button() With {.Name = "ToolBarButton45N", .Text = "BarButton45N"}
+        Me.ToolBarButton46N = New Elegant.Ui.Button() With {.Name = "ToolBarButton46N", .Text = "BarButton46N"}
+        Me.ToolBarButton47N = New Elegant.Ui.ToggleButton() With {.Name = "ToolBarButton47N", .Text = "BarButton47N"}
+        Me.ToolBarButton48N = New Elegant.Ui.Button() With {.Name = "ToolBarButton48N", .Text = "BarButton48N"}
+        Me.RibbonGroup63 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup63", .Text = "RibbonGroup63"}
+        Me.ToolBarButton45NN = New Elegant.Ui.ToggleButton() With {.Name = "ToolBarButton45NN", .Text = "BarButton45NN"}
+        Me.ToolBarButton46NN = New Elegant.Ui.ToggleButton() With {.Name = "ToolBarButton46NN", .Text = "BarButton46NN"}
+        Me.ToolBarButton47NN = New Elegant.Ui.ToggleButton() With {.Name = "ToolBarButton47NN", .Text = "BarButton47NN"}
+        Me.TLB_ShowAssumptions = New Elegant.Ui.ToggleButton() With {.Name = "TLB_ShowAssumptions", .Text = "TLB ShowAssumptions"}
+        Me.TLB_ShowKaKp = New Elegant.Ui.ToggleButton() With {.Name = "TLB_ShowKaKp", .Text = "TLB ShowKaKp"}
+        Me.RibbonGroup64 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup64", .Text = "RibbonGroup64"}
+        Me.TLSTR_TopView = New Elegant.Ui.Button() With {.Name = "TLSTR_TopView", .Text = "TLSTR TopView"}
+        Me.TLSTR_2Dplan = New Elegant.Ui.Button() With {.Name = "TLSTR_2Dplan", .Text = "TLSTR 2Dplan"}
+        Me.TLSTR_3D = New Elegant.Ui.Button() With {.Name = "TLSTR_3D", .Text = "TLSTR 3D"}
+        Me.RibbonGroup65 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup65", .Text = "RibbonGroup65"}
+        Me.Label19 = New Elegant.Ui.Label() With {.Name = "Label19", .Text = "Label19"}
+        Me.CBX_DrawItemToGraphics = New Elegant.Ui.ComboBox() With {.Name = "CBX_DrawItemToGraphics"}
+        Me.RibbonGroup66 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup66", .Text = "RibbonGroup66"}
+        Me.MNU_Gen3D = New Elegant.Ui.Button() With {.Name = "MNU_Gen3D", .Text = "Gen3D"}
+        Me.RBTN_CostOptions = New Elegant.Ui.Button() With {.Name = "RBTN_CostOptions", .Text = "CostOptions"}
+        Me.CHK_Cost_Calc = New Elegant.Ui.CheckBox() With {.Name = "CHK_Cost_Calc", .Text = "Cost Calc"}
+        Me.CHK_Schedule_Use = New Elegant.Ui.CheckBox() With {.Name = "CHK_Schedule_Use", .Text = "Schedule Use"}
+        Me.RBTN_Crews = New Elegant.Ui.Button() With {.Name = "RBTN_Crews", .Text = "Crews"}
+        Me.RBTN_StageTimes = New Elegant.Ui.Button() With {.Name = "RBTN_StageTimes", .Text = "StageTimes"}
+        Me.RBTN_Expenses = New Elegant.Ui.Button() With {.Name = "RBTN_Expenses", .Text = "Expenses"}
+        Me.ListBoringDS = New Elegant.Ui.ComboBox() With {.Name = "ListBoringDS"}
+        Me.RTXT_SurfaceEL_EL = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_SurfaceEL_EL"}
+        Me.RTXT_SurfaceEL_Center = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_SurfaceEL_Center"}
+        Me.RTXT_SurfaceEL_R = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_SurfaceEL_R"}
+        Me.Separator6 = New Elegant.Ui.Separator() With {.Name = "Separator6"}
+        Me.RibbonDrop_SurfaceOptions = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_SurfaceOptions", .Text = "SurfaceOptions"}
+        Me.RTXT_Water_Left = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_Water_Left"}
+        Me.RTXT_Water_Center = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_Water_Center"}
+        Me.RTXT_Water_Right = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_Water_Right"}
+        Me.BTN_Stage_Add = New Elegant.Ui.Button() With {.Name = "BTN_Stage_Add", .Text = "Stage Add"}
+        Me.Label1 = New Elegant.Ui.Label() With {.Name = "Label1", .Text = "Label1"}
+        Me.RibbonDrop_DrainedMode = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_DrainedMode", .Text = "DrainedMode"}
+        Me._PanelMain = New System.Windows.Forms.Panel() With {.Name = "_PanelMain", .Dock = System.Windows.Forms.DockStyle.Fill}
+        Me.SplitContainerMain = New System.Windows.Forms.SplitContainer() With {.Name = "SplitContainerMain", .Dock = System.Windows.Forms.DockStyle.Fill}
+        Me.ToolStrip1 = New System.Windows.Forms.ToolStrip() With {.Name = "ToolStrip1"}
+        Me.Tool_select = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_select", .Text = "select"}
+        Me.Tool_Erase = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Erase", .Text = "Erase"}
+        Me.Tool_Split = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Split", .Text = "Split"}
+        Me.Tool_Tieback = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Tieback", .Text = "Tieback"}
+        Me.Tool_Strut = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Strut", .Text = "Strut"}
+        Me.Tool_Raker = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Raker", .Text = "Raker"}
+        Me.Tool_Slab = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Slab", .Text = "Slab"}
+        Me.Tool_FixedSupport = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_FixedSupport", .Text = "FixedSupport"}
+        Me.Tool_Spring = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Spring", .Text = "Spring"}
+        Me.Tool_Surcharge = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Surcharge", .Text = "Surcharge"}
+        Me.Tool_PointLoad = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_PointLoad", .Text = "PointLoad"}
+        Me.Tool_AddWallSurcharge = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_AddWallSurcharge", .Text = "AddWallSurcharge"}
+        Me.Tool_AddWallLineLoad = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_AddWallLineLoad", .Text = "AddWallLineLoad"}
+        Me.Tool_DrawLine = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_DrawLine", .Text = "DrawLine"}
+        Me.Tool_Footing = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Footing", .Text = "Footing"}
+        Me.Tool_AddBldg = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_AddBldg", .Text = "AddBldg"}
+        Me.Tool_Excavate = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Excavate", .Text = "Excavate"}
+        Me.Tool_Backfill = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Backfill", .Text = "Backfill"}
+        Me.Tool_AutoDesign = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_AutoDesign", .Text = "AutoDesign"}
+        Me.TREE_ALL = New System.Windows.Forms.TreeView() With {.Name = "TREE_ALL", .Dock = System.Windows.Forms.DockStyle.Fill}
+        Me.SplitContainerCenter = New System.Windows.Forms.SplitContainer() With {.Name = "SplitContainerCenter", .Dock = System.Windows.Forms.DockStyle.Fill}
+        Me.TabControlDesignSection = New System.Windows.Forms.TabControl() With {.Name = "TabControlDesignSection", .Dock = System.Windows.Forms.DockStyle.Fill}
+        Me.ApplicationMenu1 = New Elegant.Ui.ApplicationMenu() With {.Name = "ApplicationMenu1"}
+        Me.ButtonNew = New Elegant.Ui.Button() With {.Name = "ButtonNew", .Text = "ButtonNew"}
+        Me.ButtonOpen = New Elegant.Ui.Button() With {.Name = "ButtonOpen", .Text = "ButtonOpen"}
+        Me.ButtonSave = New Elegant.Ui.Button() With {.Name = "ButtonSave", .Text = "ButtonSave"}
+        Me.ButtonImport = New Elegant.Ui.Button() With {.Name = "ButtonImport", .Text = "ButtonImport"}
+        Me.ButtonPrint = New Elegant.Ui.Button() With {.Name = "ButtonPrint", .Text = "ButtonPrint"}
+        Me.Panel4 = New Elegant.Ui.Panel() With {.Name = "Panel4"}
+        Me.ButtonGroup1 = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroup1"}
+        Me.TabControl4 = New System.Windows.Forms.TabControl() With {.Name = "TabControl4", .Dock = System.Windows.Forms.DockStyle.Fill}
+        Me.TabPage15 = New System.Windows.Forms.TabPage() With {.Name = "TabPage15", .Text = "TabPage15"}
+        Me.TXT_Anal_PRG = New System.Windows.Forms.TextBox() With {.Name = "TXT_Anal_PRG", .Location = New System.Drawing.Point(3, 3)}
+        Me.TabPage16 = New System.Windows.Forms.TabPage() With {.Name = "TabPage16", .Text = "TabPage16"}
+        Me.TXT_CalgMSG = New System.Windows.Forms.TextBox() With {.Name = "TXT_CalgMSG", .Location = New System.Drawing.Point(3, 3)}
+        Me.RBTN_Show_CF = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Show_CF", .Text = "Show CF"}
+        Me.RBTN_Show_Dim = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Show_Dim", .Text = "Show Dim"}
+        Me.RBTN_Show_Assumptions = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Show_Assumptions", .Text = "Show Assumptions"}
+        Me.RBTN_ShowXY = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_ShowXY", .Text = "ShowXY"}
+        Me.btnAxesOn2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAxesOn2", .Text = "AxesOn2"}
+        Me.RBTN_Snap = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Snap", .Text = "Snap"}
+        Me.RBTN_ZoomIn = New Elegant.Ui.Button() With {.Name = "RBTN_ZoomIn", .Text = "ZoomIn"}
+        Me.RBTN_ZoomOut = New Elegant.Ui.Button() With {.Name = "RBTN_ZoomOut", .Text = "ZoomOut"}
+        Me.RBTN_ZoomAll = New Elegant.Ui.Button() With {.Name = "RBTN_ZoomAll", .Text = "ZoomAll"}
+        Me.ButtonGroup2 = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroup2"}
+        Me.btnCalcSelected = New Elegant.Ui.Button() With {.Name = "btnCalcSelected", .Text = "CalcSelected"}
+        Me.btnCalcAll = New Elegant.Ui.Button() With {.Name = "btnCalcAll", .Text = "CalcAll"}
+        Me.LabelCalculate = New Elegant.Ui.Label() With {.Name = "LabelCalculate", .Text = "LabelCalculate"}
+        Me.CNTM_Tab = New System.Windows.Forms.ContextMenuStrip() With {.Name = "CNTM_Tab"}
+        Me.ToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "ToolStripMenuItem1", .Text = "StripMenuItem1"}
+        Me.CNTM_Right = New System.Windows.Forms.ContextMenuStrip() With {.Name = "CNTM_Right"}
+        Me.CNTM_R_Add = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "CNTM_R_Add", .Text = "R Add"}
+        Me.CNTM_R_Del = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "CNTM_R_Del", .Text = "R Del"}
+        Me.CNTM_R_Act = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "CNTM_R_Act", .Text = "R Act"}
+        Me.CNTM_R_Deact = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "CNTM_R_Deact", .Text = "R Deact"}
+        Me.SaveFileDialog1 = New System.Windows.Forms.SaveFileDialog() With {.Name = "SaveFileDialog1"}
+        Me.IMGL_DrawParatie = New System.Windows.Forms.ImageList() With {.Name = "IMGL_DrawParatie"}
+        Me.CNTM_Sections = New System.Windows.Forms.ContextMenuStrip() With {.Name = "CNTM_Sections"}
+        Me.MNU_Sections_Edit = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "MNU_Sections_Edit", .Text = "Sections Edit"}
+        Me.MNU_Section_Add = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "MNU_Section_Add", .Text = "Section Add"}
+        Me.MNU_Section_DEL = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "MNU_Section_DEL", .Text = "Section DEL"}
+        Me.MNU_Section_VIEW = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "MNU_Section_VIEW", .Text = "Section VIEW"}
+        Me.IMGL_InfoParatie = New System.Windows.Forms.ImageList() With {.Name = "IMGL_InfoParatie"}
+        Me.ToolTip1 = New System.Windows.Forms.ToolTip() With {.Name = "ToolTip1"}
+        Me.PrintDialog1 = New System.Windows.Forms.PrintDialog() With {.Name = "PrintDialog1"}
+        Me.PrintDocument1 = New System.Drawing.Printing.PrintDocument() With {.Name = "PrintDocument1"}
+        Me.OpenFileDialog1 = New System.Windows.Forms.OpenFileDialog() With {.Name = "OpenFileDialog1"}
+        Me.SaveFileDialog2 = New System.Windows.Forms.SaveFileDialog() With {.Name = "SaveFileDialog2"}
+        Me.PopupMenu1 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu1"}
+        Me.RBTM_EQ_Semirigid = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_Semirigid", .Text = "EQ Semirigid"}
+        Me.RBTM__EQ_RichardsShi = New Elegant.Ui.Button() With {.Name = "RBTM__EQ_RichardsShi", .Text = "EQ RichardsShi"}
+        Me.RBTM_EQ_WoodAuto = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_WoodAuto", .Text = "EQ WoodAuto"}
+        Me.RBTM_EQ_User = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_User", .Text = "EQ User"}
+        Me.PopupMenu2 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu2"}
+        Me.RBTM_EQ_PAR_Pervious = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_PAR_Pervious", .Text = "EQ PAR Pervious"}
+        Me.RBTM_EQ_PAR_Impervious = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_PAR_Impervious", .Text = "EQ PAR Impervious"}
+        Me.PopupMenu3 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu3"}
+        Me.RBTM_Analysis_Conventional = New Elegant.Ui.Button() With {.Name = "RBTM_Analysis_Conventional", .Text = "Analysis Conventional"}
+        Me.RBTM_Analysis_Paratie = New Elegant.Ui.Button() With {.Name = "RBTM_Analysis_Paratie", .Text = "Analysis Paratie"}
+        Me.PopupMenu6 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu6"}
+        Me.RBTM_Drained_Drained = New Elegant.Ui.Button() With {.Name = "RBTM_Drained_Drained", .Text = "Drained Drained"}
+        Me.RBTM_Drained_Undrained = New Elegant.Ui.Button() With {.Name = "RBTM_Drained_Undrained", .Text = "Drained Undrained"}
+        Me.RBTM_Drained_SelectUndrained = New Elegant.Ui.Button() With {.Name = "RBTM_Drained_SelectUndrained", .Text = "Drained SelectUndrained"}
+        Me.PopupMenu7 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu7"}
+        Me.RBTM_Water_Hydrostatic = New Elegant.Ui.Button() With {.Name = "RBTM_Water_Hydrostatic", .Text = "Water Hydrostatic"}
+        Me.RBTM_Water_SimpleFlow = New Elegant.Ui.Button() With {.Name = "RBTM_Water_SimpleFlow", .Text = "Water SimpleFlow"}
+        Me.RBTM_Water_Flownet = New Elegant.Ui.Button() With {.Name = "RBTM_Water_Flownet", .Text = "Water Flownet"}
+        Me.RBTM_Water_UserMode = New Elegant.Ui.Button() With {.Name = "RBTM_Water_UserMode", .Text = "Water UserMode"}
+        Me.PopupMenu8 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu8"}
+        Me.RBTM_DR_D_No = New Elegant.Ui.Button() With {.Name = "RBTM_DR_D_No", .Text = "DR D No"}
+        Me.RBTM_DR_D_Coulomb = New Elegant.Ui.Button() With {.Name = "RBTM_DR_D_Coulomb", .Text = "DR D Coulomb"}
+        Me.PopupMenu9 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu9"}
+        Me.RBTM_RES_D_Ignore = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_Ignore", .Text = "RES D Ignore"}
+        Me.RBTM_RES_D_Coulomb = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_Coulomb", .Text = "RES D Coulomb"}
+        Me.RBTM_RES_D_Caquot = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_Caquot", .Text = "RES D Caquot"}
+        Me.RBTM_RED_D_Lancellotta = New Elegant.Ui.Button() With {.Name = "RBTM_RED_D_Lancellotta", .Text = "RED D Lancellotta"}
+        Me.PopupMenu10 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu10"}
+        Me.RBTM_DR_D_No2 = New Elegant.Ui.Button() With {.Name = "RBTM_DR_D_No2", .Text = "DR D No2"}
+        Me.RBTM_DR_D_Coulomb2 = New Elegant.Ui.Button() With {.Name = "RBTM_DR_D_Coulomb2", .Text = "DR D Coulomb2"}
+        Me.PopupMenu11 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu11"}
+        Me.RBTM_RES_D_Ignore2 = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_Ignore2", .Text = "RES D Ignore2"}
+        Me.RBTM_RES_D_Columb2 = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_Columb2", .Text = "RES D Columb2"}
+        Me.RBTM_RES_D_Caquot2 = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_Caquot2", .Text = "RES D Caquot2"}
+        Me.RBTM_RES_D_Lancellotta2 = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_Lancellotta2", .Text = "RES D Lancellotta2"}
+        Me.PopupMenu12 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu12"}
+        Me.RBTM_Drive_Ka = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_Ka", .Text = "Drive Ka"}
+        Me.RBTM_Drive_Ko = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_Ko", .Text = "Drive Ko"}
+        Me.RBTM_Drive_Peck = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_Peck", .Text = "Drive Peck"}
+        Me.RBTM_Drive_CustomTrap = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_CustomTrap", .Text = "Drive CustomTrap"}
+        Me.RBTM_Drive_FHWA = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_FHWA", .Text = "Drive FHWA"}
+        Me.RBTM_Drive_TwoStep = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_TwoStep", .Text = "Drive TwoStep"}
+        Me.RBTM_Drive_User = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_User", .Text = "Drive User"}
+        Me.PopupMenu13 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu13"}
+        Me.RBTM_SupportMode_Normal = New Elegant.Ui.Button() With {.Name = "RBTM_SupportMode_Normal", .Text = "SupportMode Normal"}
+        Me.RBTM_SupportMode_Trib = New Elegant.Ui.Button() With {.Name = "RBTM_SupportMode_Trib", .Text = "SupportMode Trib"}
+        Me.PopupMenu14 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu14"}
+        Me.RBTM_CANT_Free = New Elegant.Ui.Button() With {.Name = "RBTM_CANT_Free", .Text = "CANT Free"}
+        Me.RBTM_CANT_Fixed = New Elegant.Ui.Button() With {.Name = "RBTM_CANT_Fixed", .Text = "CANT Fixed"}
+        Me.PopupMenu15 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu15"}
+        Me.RBTM_DR_Below_Normal = New Elegant.Ui.Button() With {.Name = "RBTM_DR_Below_Normal", .Text = "DR Below Normal"}
+        Me.RBTM_DR_Below_Zero = New Elegant.Ui.Button() With {.Name = "RBTM_DR_Below_Zero", .Text = "DR Below Zero"}
+        Me.RBTM_DR_Below_Ka = New Elegant.Ui.Button() With {.Name = "RBTM_DR_Below_Ka", .Text = "DR Below Ka"}
+        Me.PopupMenu16 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu16"}
+        Me.RBTM_RES_Kp = New Elegant.Ui.Button() With {.Name = "RBTM_RES_Kp", .Text = "RES Kp"}
+        Me.RBTM_RES_Ko = New Elegant.Ui.Button() With {.Name = "RBTM_RES_Ko", .Text = "RES Ko"}
+        Me.RBTM_RES_KoMult = New Elegant.Ui.Button() With {.Name = "RBTM_RES_KoMult", .Text = "RES KoMult"}
+        Me.RBTM_RES_KpDivide = New Elegant.Ui.Button() With {.Name = "RBTM_RES_KpDivide", .Text = "RES KpDivide"}
+        Me.RBTM_Analysis_Both = New Elegant.Ui.Button() With {.Name = "RBTM_Analysis_Both", .Text = "Analysis Both"}
+        Me.PopupMenu17 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu17"}
+        Me.RBTM_WALL1_D_No = New Elegant.Ui.Button() With {.Name = "RBTM_WALL1_D_No", .Text = "WALL1 D No"}
+        Me.RBTM_WALL1_D_PerCent = New Elegant.Ui.Button() With {.Name = "RBTM_WALL1_D_PerCent", .Text = "WALL1 D PerCent"}
+        Me.RBTM_WALL1_D_SetD = New Elegant.Ui.Button() With {.Name = "RBTM_WALL1_D_SetD", .Text = "WALL1 D SetD"}
+        Me.PopupMenu18 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu18"}
+        Me.RBTM_WALL2_D_No = New Elegant.Ui.Button() With {.Name = "RBTM_WALL2_D_No", .Text = "WALL2 D No"}
+        Me.RBTM_WALL2_D_PerCent = New Elegant.Ui.Button() With {.Name = "RBTM_WALL2_D_PerCent", .Text = "WALL2 D PerCent"}
+        Me.RBTM_WALL2_D_Set = New Elegant.Ui.Button() With {.Name = "RBTM_WALL2_D_Set", .Text = "WALL2 D Set"}
+        Me.PopupMenu19 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu19"}
+        Me.RBTM_Change_Add = New Elegant.Ui.Button() With {.Name = "RBTM_Change_Add", .Text = "Change Add"}
+        Me.RBTM_Change_EraseStageAll = New Elegant.Ui.Button() With {.Name = "RBTM_Change_EraseStageAll", .Text = "Change EraseStageAll"}
+        Me.RBTM_Change_EraseAll = New Elegant.Ui.Button() With {.Name = "RBTM_Change_EraseAll", .Text = "Change EraseAll"}
+        Me.PopupMenu20 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu20"}
+        Me.RBTM_ALL_EC3_2007 = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_EC3_2007", .Text = "ALL EC3 2007"}
+        Me.RBTM_ALL_ASD9 = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_ASD9", .Text = "ALL ASD9"}
+        Me.RBTM_ALL_LRFD13th = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_LRFD13th", .Text = "ALL LRFD13th"}
+        Me.RBTM_ALL_Italian_UNI = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_Italian_UNI", .Text = "ALL Italian UNI"}
+        Me.RBTM_ALL_BS_Steel = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_BS_Steel", .Text = "ALL BS Steel"}
+        Me.RBTM_ALL_Other = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_Other", .Text = "ALL Other"}
+        Me.PopupMenu21 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu21"}
+        Me.RBTM_CONC_E207 = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_E207", .Text = "CONC E207"}
+        Me.RBTM_CONC_ACI2008 = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_ACI2008", .Text = "CONC ACI2008"}
+        Me.RBTM_CONC_EC2_1993 = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_EC2_1993", .Text = "CONC EC2 1993"}
+        Me.RBTM_CONC_ACI2002 = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_ACI2002", .Text = "CONC ACI2002"}
+        Me.listMeasurementUnits = New Elegant.Ui.ComboBox() With {.Name = "listMeasurementUnits"}
+        Me.listLanguages = New Elegant.Ui.ComboBox() With {.Name = "listLanguages"}
+        Me.PopupMenu22 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu22"}
+        Me.RBTM_Surface_Reset = New Elegant.Ui.Button() With {.Name = "RBTM_Surface_Reset", .Text = "Surface Reset"}
+        Me.RBTM_Surface_LeftLevel = New Elegant.Ui.Button() With {.Name = "RBTM_Surface_LeftLevel", .Text = "Surface LeftLevel"}
+        Me.RBTM_Surface_RightLevel = New Elegant.Ui.Button() With {.Name = "RBTM_Surface_RightLevel", .Text = "Surface RightLevel"}
+        Me.RBTM_Surface_Table = New Elegant.Ui.Button() With {.Name = "RBTM_Surface_Table", .Text = "Surface Table"}
+        Me.RBTM_Surface_LeftBench = New Elegant.Ui.Button() With {.Name = "RBTM_Surface_LeftBench", .Text = "Surface LeftBench"}
+        Me.RBTM_Surface_LeftSlope = New Elegant.Ui.Button() With {.Name = "RBTM_Surface_LeftSlope", .Text = "Surface LeftSlope"}
+        Me.RBTM_Surface_RightBench = New Elegant.Ui.Button() With {.Name = "RBTM_Surface_RightBench", .Text = "Surface RightBench"}
+    End Sub
+
+    Private Sub InitializeComponentPart2()
+        Me.RBTM_Surface_RightSlope = New Elegant.Ui.Button() With {.Name = "RBTM_Surface_RightSlope", .Text = "Surface RightSlope"}
+        Me.RBTM_ALLother_EC3_1993 = New Elegant.Ui.Button() With {.Name = "RBTM_ALLother_EC3_1993", .Text = "ALLother EC3 1993"}
+        Me.RBTM_ALLother_LRFD2nd = New Elegant.Ui.Button() With {.Name = "RBTM_ALLother_LRFD2nd", .Text = "ALLother LRFD2nd"}
+        Me.RBTM_ALLother_LRFD2000 = New Elegant.Ui.Button() With {.Name = "RBTM_ALLother_LRFD2000", .Text = "ALLother LRFD2000"}
+        Me.RBTM_ALLother_AASHTO_ASD = New Elegant.Ui.Button() With {.Name = "RBTM_ALLother_AASHTO_ASD", .Text = "ALLother AASHTO ASD"}
+        Me.RBTM_ALLother_AASHTO_ULT00 = New Elegant.Ui.Button() With {.Name = "RBTM_ALLother_AASHTO_ULT00", .Text = "ALLother AASHTO ULT00"}
+        Me.Separator12 = New Elegant.Ui.Separator() With {.Name = "Separator12"}
+        Me.CHK_UseWall = New System.Windows.Forms.CheckedListBox() With {.Name = "CHK_UseWall", .Location = New System.Drawing.Point(3, 29)}
+        Me.PopupMenu23 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu23"}
+        Me.RTB_Base = New Elegant.Ui.Button() With {.Name = "RTB_Base", .Text = "RTB Base"}
+        Me.RTB_AutoItalian = New Elegant.Ui.Button() With {.Name = "RTB_AutoItalian", .Text = "RTB AutoItalian"}
+        Me.RTB_AutoCanadian = New Elegant.Ui.Button() With {.Name = "RTB_AutoCanadian", .Text = "RTB AutoCanadian"}
+        Me.RTB_AutoToRock = New Elegant.Ui.Button() With {.Name = "RTB_AutoToRock", .Text = "RTB AutoToRock"}
+        Me.RTB_AutoToEL = New Elegant.Ui.Button() With {.Name = "RTB_AutoToEL", .Text = "RTB AutoToEL"}
+        Me.LAB_L2 = New Elegant.Ui.Label() With {.Name = "LAB_L2", .Text = "L2"}
+        Me.LAB_L5 = New Elegant.Ui.Label() With {.Name = "LAB_L5", .Text = "L5"}
+        Me.RibbonGroupPanel46 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel46", .Text = "RibbonGroupPanel46"}
+        Me.RBTN_Results_Cost = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Cost", .Text = "Results Cost"}
+        Me.RBTN_Results_Time = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Time", .Text = "Results Time"}
+        Me.RBTN_Results_Tables = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Tables", .Text = "Results Tables"}
+        Me.PopupMenu24 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu24"}
+        Me.RBTM_STR_Standard_0 = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_0", .Text = "STR Standard 0"}
+        Me.RBTM_STR_Standard_1 = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_1", .Text = "STR Standard 1"}
+        Me.RBTM_STR_Standard_2 = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_2", .Text = "STR Standard 2"}
+        Me.Panel7 = New Elegant.Ui.Panel() With {.Name = "Panel7"}
+        Me.LAB_W_R = New Elegant.Ui.Label() With {.Name = "LAB_W_R", .Text = "W R"}
+        Me.LAB_W_C = New Elegant.Ui.Label() With {.Name = "LAB_W_C", .Text = "W C"}
+        Me.LAB_W_L = New Elegant.Ui.Label() With {.Name = "LAB_W_L", .Text = "W L"}
+        Me.Panel8 = New Elegant.Ui.Panel() With {.Name = "Panel8"}
+        Me.Label2 = New Elegant.Ui.Label() With {.Name = "Label2", .Text = "Label2"}
+        Me.LAB_CenterEL = New Elegant.Ui.Label() With {.Name = "LAB_CenterEL", .Text = "CenterEL"}
+        Me.Label8 = New Elegant.Ui.Label() With {.Name = "Label8", .Text = "Label8"}
+        Me.RBTN_Results_Settlement = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Settlement", .Text = "Results Settlement"}
+        Me.RibbonGroup1 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup1", .Text = "RibbonGroup1"}
+        Me.RDROP_Legend = New Elegant.Ui.DropDown() With {.Name = "RDROP_Legend", .Text = "RDROP Legend"}
+        Me.MNU_DIS_MOM_SHEAR = New Elegant.Ui.DropDown() With {.Name = "MNU_DIS_MOM_SHEAR", .Text = "DIS MOM SHEAR"}
+        Me.MNU_DIS_PRESSURES = New Elegant.Ui.DropDown() With {.Name = "MNU_DIS_PRESSURES", .Text = "DIS PRESSURES"}
+        Me.RDROP_DisplayResults = New Elegant.Ui.DropDown() With {.Name = "RDROP_DisplayResults", .Text = "RDROP DisplayResults"}
+        Me.PopupMenu25 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu25"}
+        Me.PopupMenu26 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu26"}
+        Me.MNU_LegendOn = New Elegant.Ui.Button() With {.Name = "MNU_LegendOn", .Text = "LegendOn"}
+        Me.MNU_LegendOff = New Elegant.Ui.Button() With {.Name = "MNU_LegendOff", .Text = "LegendOff"}
+        Me.MNU_DIS_M_Lines = New Elegant.Ui.Button() With {.Name = "MNU_DIS_M_Lines", .Text = "DIS M Lines"}
+        Me.MNU_DIS_M_Shade = New Elegant.Ui.Button() With {.Name = "MNU_DIS_M_Shade", .Text = "DIS M Shade"}
+        Me.PopupMenu27 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu27"}
+        Me.MNU_DIS_PRESS_Lines = New Elegant.Ui.Button() With {.Name = "MNU_DIS_PRESS_Lines", .Text = "DIS PRESS Lines"}
+        Me.MNU_DIS_PRESS_LinesArrows = New Elegant.Ui.Button() With {.Name = "MNU_DIS_PRESS_LinesArrows", .Text = "DIS PRESS LinesArrows"}
+        Me.MNU_DIS_PRESS_Fill_Arrows = New Elegant.Ui.Button() With {.Name = "MNU_DIS_PRESS_Fill_Arrows", .Text = "DIS PRESS Fill Arrows"}
+        Me.MNU_DIS_PRESS_Fill = New Elegant.Ui.Button() With {.Name = "MNU_DIS_PRESS_Fill", .Text = "DIS PRESS Fill"}
+        Me.PopupMenu28 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu28"}
+        Me.MNU_DIS_LeftRight = New Elegant.Ui.Button() With {.Name = "MNU_DIS_LeftRight", .Text = "DIS LeftRight"}
+        Me.MNU_DIS_Left = New Elegant.Ui.Button() With {.Name = "MNU_DIS_Left", .Text = "DIS Left"}
+        Me.MNU_DIS_Right = New Elegant.Ui.Button() With {.Name = "MNU_DIS_Right", .Text = "DIS Right"}
+        Me.MNU_DIS_Over = New Elegant.Ui.Button() With {.Name = "MNU_DIS_Over", .Text = "DIS Over"}
+        Me.ButtonGroup3 = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroup3"}
+        Me.ButtonGroup4 = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroup4"}
+        Me.ButtonGroupSeismAx = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroupSeismAx"}
+        Me.ButtonGroupSeismicAz = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroupSeismicAz"}
+        Me.ButtonGroup5 = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroup5"}
+        Me.LabelConventionalSeismic = New Elegant.Ui.Label() With {.Name = "LabelConventionalSeismic", .Text = "LabelConventionalSeismic"}
+        Me.LabelMeshDelta = New Elegant.Ui.Label() With {.Name = "LabelMeshDelta", .Text = "LabelMeshDelta"}
+        Me.ButtonGroup6 = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroup6"}
+        Me.LabelCopyFileInWD = New Elegant.Ui.Label() With {.Name = "LabelCopyFileInWD", .Text = "LabelCopyFileInWD"}
+        Me.ButtonGroup7 = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroup7"}
+        Me.LabelCalculateCosts = New Elegant.Ui.Label() With {.Name = "LabelCalculateCosts", .Text = "LabelCalculateCosts"}
+        Me.ButtonGroup8 = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroup8"}
+        Me.LabelEstimateProjSch = New Elegant.Ui.Label() With {.Name = "LabelEstimateProjSch", .Text = "LabelEstimateProjSch"}
+        Me.ButtonGroupWallEmb = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroupWallEmb"}
+        Me.LabelOptimizeWallEmb = New Elegant.Ui.Label() With {.Name = "LabelOptimizeWallEmb", .Text = "LabelOptimizeWallEmb"}
+        Me.Separator29 = New Elegant.Ui.Separator() With {.Name = "Separator29"}
+        Me.TOG_DisplayRatiosAsDiagrams = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DisplayRatiosAsDiagrams", .Text = "DisplayRatiosAsDiagrams"}
+        Me.RBTM_ALL_NTC_2008 = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_NTC_2008", .Text = "ALL NTC 2008"}
+        Me.Separator30 = New Elegant.Ui.Separator() With {.Name = "Separator30"}
+        Me.Separator31 = New Elegant.Ui.Separator() With {.Name = "Separator31"}
+        Me.RBTM_CONC_NTC2008 = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_NTC2008", .Text = "CONC NTC2008"}
+        Me.Separator32 = New Elegant.Ui.Separator() With {.Name = "Separator32"}
+        Me.autosaveTimer = New System.Windows.Forms.Timer() With {.Name = "autosaveTimer"}
+        Me.RBTM_EQ_PAR_Auto = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_PAR_Auto", .Text = "EQ PAR Auto"}
+        Me.ColumnHeader1 = New System.Windows.Forms.ColumnHeader() With {.Name = "ColumnHeader1"}
+        Me.BTN_CloseProgram = New Elegant.Ui.Button() With {.Name = "BTN_CloseProgram", .Text = "CloseProgram"}
+        Me.RibbonGroup6 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup6", .Text = "RibbonGroup6"}
+        Me.BTN_WhatIsNew = New Elegant.Ui.Button() With {.Name = "BTN_WhatIsNew", .Text = "WhatIsNew"}
+        Me.ProgressBar1 = New System.Windows.Forms.ProgressBar() With {.Name = "ProgressBar1", .Location = New System.Drawing.Point(3, 55)}
+        Me.recentDocumentControl = New Elegant.Ui.RecentDocumentsControl() With {.Name = "recentDocumentControl"}
+        Me.BTN_EditMaxPassivePressureLimit = New Elegant.Ui.Button() With {.Name = "BTN_EditMaxPassivePressureLimit", .Text = "EditMaxPassivePressureLimit"}
+        Me.Separator33 = New Elegant.Ui.Separator() With {.Name = "Separator33"}
+        Me.BTN_DoNotPerformWallSTR = New Elegant.Ui.ToggleButton() With {.Name = "BTN_DoNotPerformWallSTR", .Text = "DoNotPerformWallSTR"}
+        Me.Separator34 = New Elegant.Ui.Separator() With {.Name = "Separator34"}
+        Me.BTN_HighSeismicCriteria = New Elegant.Ui.ToggleButton() With {.Name = "BTN_HighSeismicCriteria", .Text = "HighSeismicCriteria"}
+        Me.RGROUP_PARATIE_FS = New Elegant.Ui.RibbonGroup() With {.Name = "RGROUP_PARATIE_FS", .Text = "RGROUP PARATIE FS"}
+        Me.CHK_UseParatieConventionalFS = New Elegant.Ui.CheckBox() With {.Name = "CHK_UseParatieConventionalFS", .Text = "UseParatieConventionalFS"}
+        Me.BTN_recentFiles = New Elegant.Ui.DropDown() With {.Name = "BTN_recentFiles", .Text = "recentFiles"}
+        Me.RecentFilesPopup = New Elegant.Ui.ApplicationMenuRightPanePopupMenu() With {.Name = "RecentFilesPopup"}
+        Me.BTN_OpenHelpManual = New Elegant.Ui.Button() With {.Name = "BTN_OpenHelpManual", .Text = "OpenHelpManual"}
+        Me.RibbonGroup14 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup14", .Text = "RibbonGroup14"}
+        Me.Button2 = New Elegant.Ui.Button() With {.Name = "Button2", .Text = "Button2"}
+        Me.Button3 = New Elegant.Ui.Button() With {.Name = "Button3", .Text = "Button3"}
+        Me.GROUP_Cracking = New Elegant.Ui.RibbonGroup() With {.Name = "GROUP_Cracking", .Text = "GROUP Cracking"}
+        Me.CHK_UseLongTerm = New Elegant.Ui.CheckBox() With {.Name = "CHK_UseLongTerm", .Text = "UseLongTerm"}
+        Me.TXT_CrackLongTerm = New Elegant.Ui.TextBox() With {.Name = "TXT_CrackLongTerm"}
+        Me.TXT_CrackShortTerm = New Elegant.Ui.TextBox() With {.Name = "TXT_CrackShortTerm"}
+        Me.TimerCav = New System.Windows.Forms.Timer() With {.Name = "TimerCav"}
+        Me.Separator35 = New Elegant.Ui.Separator() With {.Name = "Separator35"}
+        Me.TOG_OptimizeWedge = New Elegant.Ui.ToggleButton() With {.Name = "TOG_OptimizeWedge", .Text = "OptimizeWedge"}
+        Me.Separator36 = New Elegant.Ui.Separator() With {.Name = "Separator36"}
+        Me.TOG_KaC1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_KaC1", .Text = "KaC1"}
+        Me.TOG_KpC1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_KpC1", .Text = "KpC1"}
+        Me.Separator37 = New Elegant.Ui.Separator() With {.Name = "Separator37"}
+        Me.TOG_KaC2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_KaC2", .Text = "KaC2"}
+        Me.TOG_KpC2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_KpC2", .Text = "KpC2"}
+        Me.BTN_OpenDocsWeb = New Elegant.Ui.Button() With {.Name = "BTN_OpenDocsWeb", .Text = "OpenDocsWeb"}
+        Me.RibbonGroup15 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup15", .Text = "RibbonGroup15"}
+        Me.BTN_OpenExamplesClassic = New Elegant.Ui.Button() With {.Name = "BTN_OpenExamplesClassic", .Text = "OpenExamplesClassic"}
+        Me.BTN_OpenExamplesNL = New Elegant.Ui.Button() With {.Name = "BTN_OpenExamplesNL", .Text = "OpenExamplesNL"}
+        Me.ButtonGroup11 = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroup11"}
+        Me.CHK_IgnoreComments = New Elegant.Ui.CheckBox() With {.Name = "CHK_IgnoreComments", .Text = "IgnoreComments"}
+        Me.LAB_CommentsParatie = New Elegant.Ui.Label() With {.Name = "LAB_CommentsParatie", .Text = "CommentsParatie"}
+        Me.BTN_OpenTheoryMan = New Elegant.Ui.Button() With {.Name = "BTN_OpenTheoryMan", .Text = "OpenTheoryMan"}
+        Me.RibbonTabPageOptimize = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPageOptimize", .Text = "Optimize"}
+        Me.RibbonGroup17 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup17", .Text = "RibbonGroup17"}
+        Me.BTN_DES_Support = New Elegant.Ui.ToggleButton() With {.Name = "BTN_DES_Support", .Text = "DES Support"}
+        Me.Tool_DES_Support = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_DES_Support", .Text = "DES Support"}
+        Me.RibbonGroup18 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup18", .Text = "RibbonGroup18"}
+        Me.BTN_Redesign_Options = New Elegant.Ui.Button() With {.Name = "BTN_Redesign_Options", .Text = "Redesign Options"}
+        Me.BTN_WedgeOptions = New Elegant.Ui.Button() With {.Name = "BTN_WedgeOptions", .Text = "WedgeOptions"}
+        Me.BTN_CustomLayers = New Elegant.Ui.SplitButton() With {.Name = "BTN_CustomLayers", .Text = "CustomLayers"}
+        Me.PopupMenu37 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu37"}
+        Me.TOG_customLayers = New Elegant.Ui.ToggleButton() With {.Name = "TOG_customLayers", .Text = "customLayers"}
+        Me.BTN_ResetCustomLayers = New Elegant.Ui.Button() With {.Name = "BTN_ResetCustomLayers", .Text = "ResetCustomLayers"}
+        Me.TOG_DrawCustomLayerLine = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawCustomLayerLine", .Text = "DrawCustomLayerLine"}
+        Me.RBTN_SlopeShowALL = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_SlopeShowALL", .Text = "SlopeShowALL"}
+        Me.DRP_SlopeOther = New Elegant.Ui.DropDown() With {.Name = "DRP_SlopeOther", .Text = "SlopeOther"}
+        Me.PopupMenu38 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu38"}
+        Me.TOG_SlopeArrows = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SlopeArrows", .Text = "SlopeArrows"}
+        Me.TOG_SlopeShowNormal = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SlopeShowNormal", .Text = "SlopeShowNormal"}
+        Me.TOG_SlopeShowWater = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SlopeShowWater", .Text = "SlopeShowWater"}
+        Me.TOG_SlopeShowShear = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SlopeShowShear", .Text = "SlopeShowShear"}
+        Me.TOG_SlopeShowSelected = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SlopeShowSelected", .Text = "SlopeShowSelected"}
+        Me.TOG_SlopeShowSliceVals = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SlopeShowSliceVals", .Text = "SlopeShowSliceVals"}
+        Me.TOG_SlopeShowInterslice = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SlopeShowInterslice", .Text = "SlopeShowInterslice"}
+        Me.TOG_SlopeShowCoord = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SlopeShowCoord", .Text = "SlopeShowCoord"}
+        Me.Group_GEO_OPT = New Elegant.Ui.RibbonGroup() With {.Name = "Group_GEO_OPT", .Text = "Group GEO OPT"}
+        Me.TOG_AutoDes_GEO_TB = New Elegant.Ui.ToggleButton() With {.Name = "TOG_AutoDes_GEO_TB", .Text = "AutoDes GEO TB"}
+        Me.TOG_AutoDesignWall = New Elegant.Ui.ToggleButton() With {.Name = "TOG_AutoDesignWall", .Text = "AutoDesignWall"}
+        Me.RibbonGroup19 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup19", .Text = "RibbonGroup19"}
+        Me.RibbonSlope = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonSlope", .Text = "Slope"}
+        Me.RibbonGroup48 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup48", .Text = "RibbonGroup48"}
+        Me.ButtonGroup10 = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroup10"}
+        Me.CHK_Slope_Use = New Elegant.Ui.CheckBox() With {.Name = "CHK_Slope_Use", .Text = "Slope Use"}
+        Me.LabelPerformGlobalStability = New Elegant.Ui.Label() With {.Name = "LabelPerformGlobalStability", .Text = "LabelPerformGlobalStability"}
+        Me.RBTN_Slope_Options = New Elegant.Ui.Button() With {.Name = "RBTN_Slope_Options", .Text = "Slope Options"}
+        Me.Separator42 = New Elegant.Ui.Separator() With {.Name = "Separator42"}
+        Me.BTN_SLP_ANALYSIS_OPT = New Elegant.Ui.SplitButton() With {.Name = "BTN_SLP_ANALYSIS_OPT", .Text = "SLP ANALYSIS OPT"}
+        Me.Separator39 = New Elegant.Ui.Separator() With {.Name = "Separator39"}
+        Me.BTN_SlopeSurfaceType = New Elegant.Ui.SplitButton() With {.Name = "BTN_SlopeSurfaceType", .Text = "SlopeSurfaceType"}
+        Me.BTN_SLP_CENTER_OPT = New Elegant.Ui.SplitButton() With {.Name = "BTN_SLP_CENTER_OPT", .Text = "SLP CENTER OPT"}
+        Me.BTN_SLP_RAD_OPT = New Elegant.Ui.SplitButton() With {.Name = "BTN_SLP_RAD_OPT", .Text = "SLP RAD OPT"}
+        Me.Separator40 = New Elegant.Ui.Separator() With {.Name = "Separator40"}
+        Me.TOG_SLOPE_Rsingle = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_Rsingle", .Text = "SLOPE Rsingle"}
+        Me.TOG_SLOPE_RADIUS_2P = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_RADIUS_2P", .Text = "SLOPE RADIUS 2P"}
+        Me.TOG_SLOPE_RECT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_RECT", .Text = "SLOPE RECT"}
+        Me.TOG_DrawUserSlope = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawUserSlope", .Text = "DrawUserSlope"}
+        Me.TOG_SlopeDrawBlockPTS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SlopeDrawBlockPTS", .Text = "SlopeDrawBlockPTS"}
+        Me.TOG_Slope_PickCenter = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Slope_PickCenter", .Text = "Slope PickCenter"}
+        Me.PopupMenu33 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu33"}
+        Me.TOG_SLP_ANAL_MP = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLP_ANAL_MP", .Text = "SLP ANAL MP"}
+        Me.TOG_SLP_ANAL_SPENCER = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLP_ANAL_SPENCER", .Text = "SLP ANAL SPENCER"}
+        Me.TOG_StoreIntermediateSurfaces = New Elegant.Ui.ToggleButton() With {.Name = "TOG_StoreIntermediateSurfaces", .Text = "StoreIntermediateSurfaces"}
+        Me.Separator41 = New Elegant.Ui.Separator() With {.Name = "Separator41"}
+        Me.PopupMenu34 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu34"}
+        Me.BTN_SLP_CENTER_RECT = New Elegant.Ui.Button() With {.Name = "BTN_SLP_CENTER_RECT", .Text = "SLP CENTER RECT"}
+        Me.PopupMenu35 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu35"}
+        Me.BTN_SLP_SUR_CIRCULAR = New Elegant.Ui.Button() With {.Name = "BTN_SLP_SUR_CIRCULAR", .Text = "SLP SUR CIRCULAR"}
+        Me.BTN_SLP_SUR_CIRC_ACTW = New Elegant.Ui.Button() With {.Name = "BTN_SLP_SUR_CIRC_ACTW", .Text = "SLP SUR CIRC ACTW"}
+        Me.BTN_SLP_SUR_CIRC_PASW = New Elegant.Ui.ToggleButton() With {.Name = "BTN_SLP_SUR_CIRC_PASW", .Text = "SLP SUR CIRC PASW"}
+        Me.BTN_SLP_SUR_CIRC_ACTPASW = New Elegant.Ui.Button() With {.Name = "BTN_SLP_SUR_CIRC_ACTPASW", .Text = "SLP SUR CIRC ACTPASW"}
+        Me.Button6 = New Elegant.Ui.Button() With {.Name = "Button6", .Text = "Button6"}
+        Me.BTN_SLP_SUR_USER = New Elegant.Ui.Button() With {.Name = "BTN_SLP_SUR_USER", .Text = "SLP SUR USER"}
+        Me.BTN_SLP_CENTER_PT = New Elegant.Ui.Button() With {.Name = "BTN_SLP_CENTER_PT", .Text = "SLP CENTER PT"}
+        Me.Separator44 = New Elegant.Ui.Separator() With {.Name = "Separator44"}
+        Me.BTN_SLP_CENTER_RECT_REL = New Elegant.Ui.ToggleButton() With {.Name = "BTN_SLP_CENTER_RECT_REL", .Text = "SLP CENTER RECT REL"}
+        Me.BTN_SLP_CENTER_PT_REL = New Elegant.Ui.Button() With {.Name = "BTN_SLP_CENTER_PT_REL", .Text = "SLP CENTER PT REL"}
+        Me.PopupMenu36 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu36"}
+        Me.BTN_SLP_RAD_SINGLE = New Elegant.Ui.Button() With {.Name = "BTN_SLP_RAD_SINGLE", .Text = "SLP RAD SINGLE"}
+        Me.BTN_SLP_RAD_2P = New Elegant.Ui.Button() With {.Name = "BTN_SLP_RAD_2P", .Text = "SLP RAD 2P"}
+        Me.BTN_SLP_RAD_2VAL = New Elegant.Ui.Button() With {.Name = "BTN_SLP_RAD_2VAL", .Text = "SLP RAD 2VAL"}
+        Me.Ribbon_SLP_Draw = New Elegant.Ui.RibbonGroup() With {.Name = "Ribbon_SLP_Draw", .Text = "SLP Draw"}
+        Me.BTN_SLP_SUR_BLOCK = New Elegant.Ui.Button() With {.Name = "BTN_SLP_SUR_BLOCK", .Text = "SLP SUR BLOCK"}
+        Me.RibbonGroup20 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup20", .Text = "RibbonGroup20"}
+        Me.Ribbon_SlopeCode = New Elegant.Ui.RibbonGroup() With {.Name = "Ribbon_SlopeCode", .Text = "SlopeCode"}
+        Me.Panel11 = New Elegant.Ui.Panel() With {.Name = "Panel11"}
+        Me.LAB_SlopeCode = New Elegant.Ui.Label() With {.Name = "LAB_SlopeCode", .Text = "SlopeCode"}
+        Me.ButtonGroup12 = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroup12"}
+        Me.CHK_UseSlopeCode = New Elegant.Ui.CheckBox() With {.Name = "CHK_UseSlopeCode", .Text = "UseSlopeCode"}
+        Me.Label12 = New Elegant.Ui.Label() With {.Name = "Label12", .Text = "Label12"}
+        Me.Separator7 = New Elegant.Ui.Separator() With {.Name = "Separator7"}
+        Me.BTN_SelectSlopeCode = New Elegant.Ui.Button() With {.Name = "BTN_SelectSlopeCode", .Text = "SelectSlopeCode"}
+        Me.PopupMenu29 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu29"}
+        Me.BTN_SCODES_GEN_EUR07 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_EUR07", .Text = "SCODES GEN EUR07"}
+        Me.Separator22 = New Elegant.Ui.Separator() With {.Name = "Separator22"}
+        Me.BTN_SCODES_GEN_DM08 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_DM08", .Text = "SCODES GEN DM08"}
+        Me.RibbonGroup21 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup21", .Text = "RibbonGroup21"}
+        Me.PopupMenu39 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu39"}
+        Me.BTN_NailsIncludeShear = New Elegant.Ui.Button() With {.Name = "BTN_NailsIncludeShear", .Text = "NailsIncludeShear"}
+        Me.BTN_NailsIgnoreShear = New Elegant.Ui.Button() With {.Name = "BTN_NailsIgnoreShear", .Text = "NailsIgnoreShear"}
+        Me.Separator46 = New Elegant.Ui.Separator() With {.Name = "Separator46"}
+        Me.BTN_SoilNails_External = New Elegant.Ui.Button() With {.Name = "BTN_SoilNails_External", .Text = "SoilNails External"}
+        Me.BTN_SoilNails_Internal = New Elegant.Ui.Button() With {.Name = "BTN_SoilNails_Internal", .Text = "SoilNails Internal"}
+        Me.BTN_TableSoilNails = New Elegant.Ui.SplitButton() With {.Name = "BTN_TableSoilNails", .Text = "TableSoilNails"}
+        Me.Separator47 = New Elegant.Ui.Separator() With {.Name = "Separator47"}
+        Me.BTN_RepositionNails = New Elegant.Ui.Button() With {.Name = "BTN_RepositionNails", .Text = "RepositionNails"}
+        Me.btnAddNail = New Elegant.Ui.ToggleButton() With {.Name = "btnAddNail", .Text = "AddNail"}
+        Me.btnAddNailGroup = New Elegant.Ui.ToggleButton() With {.Name = "btnAddNailGroup", .Text = "AddNailGroup"}
+        Me.Separator48 = New Elegant.Ui.Separator() With {.Name = "Separator48"}
+        Me.BTN_NailsActivate = New Elegant.Ui.Button() With {.Name = "BTN_NailsActivate", .Text = "NailsActivate"}
+        Me.BTN_NailsDeactivate = New Elegant.Ui.Button() With {.Name = "BTN_NailsDeactivate", .Text = "NailsDeactivate"}
+        Me.Separator49 = New Elegant.Ui.Separator() With {.Name = "Separator49"}
+        Me.BTN_NailsErase = New Elegant.Ui.Button() With {.Name = "BTN_NailsErase", .Text = "NailsErase"}
+        Me.RibbonGroup22 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup22", .Text = "RibbonGroup22"}
+        Me.BTN_ImportDXF = New Elegant.Ui.SplitButton() With {.Name = "BTN_ImportDXF", .Text = "ImportDXF"}
+        Me.BTN_CPT = New Elegant.Ui.SplitButton() With {.Name = "BTN_CPT", .Text = "CPT"}
+        Me.PopupMenu40 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu40"}
+        Me.BTN_ImportGeologismiki = New Elegant.Ui.Button() With {.Name = "BTN_ImportGeologismiki", .Text = "ImportGeologismiki"}
+        Me.BTN_ExtractCPTtoBorings = New Elegant.Ui.Button() With {.Name = "BTN_ExtractCPTtoBorings", .Text = "ExtractCPTtoBorings"}
+        Me.Button4 = New Elegant.Ui.Button() With {.Name = "Button4", .Text = "Button4"}
+        Me.RibbonGroup23 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup23", .Text = "RibbonGroup23"}
+        Me.DropSave = New Elegant.Ui.DropDown() With {.Name = "DropSave", .Text = "DropSave"}
+        Me.PopupMenu41 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu41"}
+        Me.DropOpen = New Elegant.Ui.DropDown() With {.Name = "DropOpen", .Text = "DropOpen"}
+        Me.PopupMenu42 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu42"}
+        Me.BTN_Save2 = New Elegant.Ui.Button() With {.Name = "BTN_Save2", .Text = "Save2"}
+        Me.BTN_Open2 = New Elegant.Ui.Button() With {.Name = "BTN_Open2", .Text = "Open2"}
+        Me.SPL_AdvancedNLoptions = New Elegant.Ui.SplitButton() With {.Name = "SPL_AdvancedNLoptions", .Text = "SPL AdvancedNLoptions"}
+        Me.PopupMenu43 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu43"}
+        Me.TOG_AdjustKoWithFR = New Elegant.Ui.ToggleButton() With {.Name = "TOG_AdjustKoWithFR", .Text = "AdjustKoWithFR"}
+        Me.TOG_UseActualKaKPinParatie = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UseActualKaKPinParatie", .Text = "UseActualKaKPinParatie"}
+        Me.Separator51 = New Elegant.Ui.Separator() With {.Name = "Separator51"}
+        Me.TOG_AllowSlaveTension = New Elegant.Ui.ToggleButton() With {.Name = "TOG_AllowSlaveTension", .Text = "AllowSlaveTension"}
+        Me.Ribbon_SlopeCalculate = New Elegant.Ui.RibbonGroup() With {.Name = "Ribbon_SlopeCalculate", .Text = "SlopeCalculate"}
+        Me.BTN_SlopeCalculate = New Elegant.Ui.Button() With {.Name = "BTN_SlopeCalculate", .Text = "SlopeCalculate"}
+        Me.Separator52 = New Elegant.Ui.Separator() With {.Name = "Separator52"}
+        Me.btnWater = New Elegant.Ui.SplitButton() With {.Name = "btnWater", .Text = "Water"}
+        Me.PopupMenu44 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu44"}
+        Me.TOG_DrawGWT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawGWT", .Text = "DrawGWT"}
+        Me.TOG_DrawPorePressureLine = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawPorePressureLine", .Text = "DrawPorePressureLine"}
+        Me.Separator53 = New Elegant.Ui.Separator() With {.Name = "Separator53"}
+        Me.RBTN_Water_DefineUserPress = New Elegant.Ui.Button() With {.Name = "RBTN_Water_DefineUserPress", .Text = "Water DefineUserPress"}
+        Me.Separator54 = New Elegant.Ui.Separator() With {.Name = "Separator54"}
+        Me.TOG_UseWaterLiner = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UseWaterLiner", .Text = "UseWaterLiner"}
+        Me.BTN_IntegrityCheck = New Elegant.Ui.Button() With {.Name = "BTN_IntegrityCheck", .Text = "IntegrityCheck"}
+        Me.Separator55 = New Elegant.Ui.Separator() With {.Name = "Separator55"}
+        Me.TOG_FR_OnClays1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FR_OnClays1", .Text = "FR OnClays1"}
+        Me.Separator56 = New Elegant.Ui.Separator() With {.Name = "Separator56"}
+        Me.TOG_FR_OnClays2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FR_OnClays2", .Text = "FR OnClays2"}
+        Me.DROP_CF_Table = New Elegant.Ui.DropDown() With {.Name = "DROP_CF_Table", .Text = "DROP CF Table"}
+        Me.PopupMenu4 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu4"}
+        Me.TOG_CF_TAB_0 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CF_TAB_0", .Text = "CF TAB 0"}
+        Me.TOG_CF_TAB_1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CF_TAB_1", .Text = "CF TAB 1"}
+        Me.TOG_CF_TAB_2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CF_TAB_2", .Text = "CF TAB 2"}
+        Me.TOG_CF_TAB_3 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CF_TAB_3", .Text = "CF TAB 3"}
+        Me.Separator57 = New Elegant.Ui.Separator() With {.Name = "Separator57"}
+        Me.TOG_CustomResultAxisPos = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CustomResultAxisPos", .Text = "CustomResultAxisPos"}
+        Me.NUM_ResultAxesZ = New Elegant.Ui.NumericUpDown() With {.Name = "NUM_ResultAxesZ"}
+        Me.Ribbon_Scracth = New Elegant.Ui.RibbonGroup() With {.Name = "Ribbon_Scracth", .Text = "Scracth"}
+        Me.BTN_OpenScratch = New Elegant.Ui.Button() With {.Name = "BTN_OpenScratch", .Text = "OpenScratch"}
+        Me.Separator58 = New Elegant.Ui.Separator() With {.Name = "Separator58"}
+        Me.BTN_SCODES_GEN_XP94 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_XP94", .Text = "SCODES GEN XP94"}
+        Me.Separator59 = New Elegant.Ui.Separator() With {.Name = "Separator59"}
+        Me.BTN_SCODES_GEN_GR = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_GR", .Text = "SCODES GEN GR"}
+        Me.Separator60 = New Elegant.Ui.Separator() With {.Name = "Separator60"}
+        Me.BTN_SCODES_GEN_DIN = New Elegant.Ui.ToggleButton() With {.Name = "BTN_SCODES_GEN_DIN", .Text = "SCODES GEN DIN"}
+        Me.Separator61 = New Elegant.Ui.Separator() With {.Name = "Separator61"}
+        Me.BTN_SCODES_GEN_AASHTO2010 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_AASHTO2010", .Text = "SCODES GEN AASHTO2010"}
+        Me.Separator62 = New Elegant.Ui.Separator() With {.Name = "Separator62"}
+        Me.BTN_STRC_US_AASHTO = New Elegant.Ui.Button() With {.Name = "BTN_STRC_US_AASHTO", .Text = "STRC US AASHTO"}
+        Me.Separator_SlopeType = New Elegant.Ui.Separator() With {.Name = "Separator_SlopeType"}
+        Me.TOG_SLOPE_CHAR_0 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_0", .Text = "SLOPE CHAR 0"}
+        Me.TOG_SLOPE_CHAR_1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_1", .Text = "SLOPE CHAR 1"}
+        Me.TOG_SLOPE_CHAR_2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_2", .Text = "SLOPE CHAR 2"}
+        Me.TOG_SLOPE_CHAR_3 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_3", .Text = "SLOPE CHAR 3"}
+        Me.TOG_SLOPE_CHAR_4 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_4", .Text = "SLOPE CHAR 4"}
+        Me.TOG_SLOPE_CHAR_5 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_5", .Text = "SLOPE CHAR 5"}
+        Me.Panel6 = New System.Windows.Forms.Panel() With {.Name = "Panel6", .Location = New System.Drawing.Point(3, 81)}
+        Me.btnMoveUp = New Elegant.Ui.Button() With {.Name = "btnMoveUp", .Text = "MoveUp"}
+        Me.btnMoveDown = New Elegant.Ui.Button() With {.Name = "btnMoveDown", .Text = "MoveDown"}
+        Me.buttonAddBlankDS = New Elegant.Ui.Button() With {.Name = "buttonAddBlankDS", .Text = "buttonAddBlankDS"}
+        Me.BTN_VisitPellavia = New Elegant.Ui.Button() With {.Name = "BTN_VisitPellavia", .Text = "VisitPellavia"}
+        Me.ColumnHeader2 = New System.Windows.Forms.ColumnHeader() With {.Name = "ColumnHeader2"}
+        Me.ColumnHeader3 = New System.Windows.Forms.ColumnHeader() With {.Name = "ColumnHeader3"}
+        Me.ColumnHeader4 = New System.Windows.Forms.ColumnHeader() With {.Name = "ColumnHeader4"}
+        Me.RibbonGroup24 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup24", .Text = "RibbonGroup24"}
+        Me.SPLT_Trench = New Elegant.Ui.SplitButton() With {.Name = "SPLT_Trench", .Text = "Trench"}
+        Me.BTN_AnalyzeTrench = New Elegant.Ui.Button() With {.Name = "BTN_AnalyzeTrench", .Text = "AnalyzeTrench"}
+        Me.PopupMenu45 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu45"}
+        Me.BTN_TrenchResults = New Elegant.Ui.Button() With {.Name = "BTN_TrenchResults", .Text = "TrenchResults"}
+        Me.BTN_Trench_TableResults = New Elegant.Ui.Button() With {.Name = "BTN_Trench_TableResults", .Text = "Trench TableResults"}
+        Me.BTN_SaveAsVersion2011_1 = New Elegant.Ui.Button() With {.Name = "BTN_SaveAsVersion2011_1", .Text = "SaveAsVersion2011 1"}
+        Me.RibbonTabPageMSE = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPageMSE", .Text = "MSE"}
+        Me.RibbonGroup25 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup25", .Text = "RibbonGroup25"}
+        Me.SplitButton1 = New Elegant.Ui.SplitButton() With {.Name = "SplitButton1", .Text = "SplitButton1"}
+        Me.TOG_Draw_SoilReinforcement = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Draw_SoilReinforcement", .Text = "Draw SoilReinforcement"}
+        Me.TOG_DrawSoilReinforcementGroup = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawSoilReinforcementGroup", .Text = "DrawSoilReinforcementGroup"}
+        Me.btnDrawSoilNailFace = New Elegant.Ui.ToggleButton() With {.Name = "btnDrawSoilNailFace", .Text = "DrawSoilNailFace"}
+        Me.PopupMenu47 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu47"}
+        Me.BTN_SoilR_PositionOnSurface = New Elegant.Ui.Button() With {.Name = "BTN_SoilR_PositionOnSurface", .Text = "SoilR PositionOnSurface"}
+        Me.BTN_SoilR_EraseAll = New Elegant.Ui.Button() With {.Name = "BTN_SoilR_EraseAll", .Text = "SoilR EraseAll"}
+        Me.RibbonGroupMSE = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupMSE", .Text = "MSE"}
+        Me.Tog_AddMSE = New Elegant.Ui.ToggleButton() With {.Name = "Tog_AddMSE", .Text = "AddMSE"}
+        Me.SPLT_MSE_Options = New Elegant.Ui.SplitButton() With {.Name = "SPLT_MSE_Options", .Text = "MSE Options"}
+        Me.PopupMenu48 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu48"}
+        Me.BTN_EraseMSEwalls = New Elegant.Ui.Button() With {.Name = "BTN_EraseMSEwalls", .Text = "EraseMSEwalls"}
+        Me.BTN_Tutorials = New Elegant.Ui.Button() With {.Name = "BTN_Tutorials", .Text = "Tutorials"}
+        Me.GRB_BatchOptions = New Elegant.Ui.RibbonGroup() With {.Name = "GRB_BatchOptions", .Text = "BatchOptions"}
+        Me.BTN_PerformBatchTesting = New Elegant.Ui.Button() With {.Name = "BTN_PerformBatchTesting", .Text = "PerformBatchTesting"}
+        Me.BTN_CompareBatchFiles = New Elegant.Ui.Button() With {.Name = "BTN_CompareBatchFiles", .Text = "CompareBatchFiles"}
+        Me.Separator63 = New Elegant.Ui.Separator() With {.Name = "Separator63"}
+        Me.Separator64 = New Elegant.Ui.Separator() With {.Name = "Separator64"}
+        Me.btnToolExcavate2 = New Elegant.Ui.ToggleButton() With {.Name = "btnToolExcavate2", .Text = "ToolExcavate2"}
+        Me.btnToolBackfill2 = New Elegant.Ui.ToggleButton() With {.Name = "btnToolBackfill2", .Text = "ToolBackfill2"}
+        Me.Separator45 = New Elegant.Ui.Separator() With {.Name = "Separator45"}
+        Me.DRP_ThrustMode = New Elegant.Ui.DropDown() With {.Name = "DRP_ThrustMode", .Text = "ThrustMode"}
+        Me.PopupMenu49 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu49"}
+        Me.BTN_ThrustAuto = New Elegant.Ui.Button() With {.Name = "BTN_ThrustAuto", .Text = "ThrustAuto"}
+        Me.BTN_Thrust_Man0 = New Elegant.Ui.Button() With {.Name = "BTN_Thrust_Man0", .Text = "Thrust Man0"}
+        Me.BTN_Thrust_Man1 = New Elegant.Ui.Button() With {.Name = "BTN_Thrust_Man1", .Text = "Thrust Man1"}
+        Me.PopupMenu50 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu50"}
+        Me.btnMaterialConcrete = New Elegant.Ui.Button() With {.Name = "btnMaterialConcrete", .Text = "MaterialConcrete"}
+        Me.btnReinforcementSteel = New Elegant.Ui.Button() With {.Name = "btnReinforcementSteel", .Text = "ReinforcementSteel"}
+        Me.btnSteel = New Elegant.Ui.Button() With {.Name = "btnSteel", .Text = "Steel"}
+        Me.Separator65 = New Elegant.Ui.Separator() With {.Name = "Separator65"}
+        Me.btnMaterialUser = New Elegant.Ui.Button() With {.Name = "btnMaterialUser", .Text = "MaterialUser"}
+        Me.btnMaterialTimber = New Elegant.Ui.Button() With {.Name = "btnMaterialTimber", .Text = "MaterialTimber"}
+        Me.DRP_ProblemType = New Elegant.Ui.DropDown() With {.Name = "DRP_ProblemType", .Text = "ProblemType"}
+        Me.PopupMenu51 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu51"}
+        Me.TOG_ProblemType_Auto = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ProblemType_Auto", .Text = "ProblemType Auto"}
+        Me.TOG_ProblemType_0 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ProblemType_0", .Text = "ProblemType 0"}
+        Me.TOG_ProblemType_1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ProblemType_1", .Text = "ProblemType 1"}
+        Me.TOG_ProblemType_3 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ProblemType_3", .Text = "ProblemType 3"}
+        Me.Separator66 = New Elegant.Ui.Separator() With {.Name = "Separator66"}
+        Me.BTN_LinkDS = New Elegant.Ui.Button() With {.Name = "BTN_LinkDS", .Text = "LinkDS"}
+        Me.TOG_ProblemType_2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ProblemType_2", .Text = "ProblemType 2"}
+        Me.BTN_STR_MatChange2 = New Elegant.Ui.SplitButton() With {.Name = "BTN_STR_MatChange2", .Text = "STR MatChange2"}
+        Me.PopupMenu52 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu52"}
+        Me.BTN_Edit_STRmatChanges = New Elegant.Ui.Button() With {.Name = "BTN_Edit_STRmatChanges", .Text = "Edit STRmatChanges"}
+        Me.BTN_STRmatChange_Erase = New Elegant.Ui.Button() With {.Name = "BTN_STRmatChange_Erase", .Text = "STRmatChange Erase"}
+        Me.BTN_STRmatChange_EraseAll = New Elegant.Ui.Button() With {.Name = "BTN_STRmatChange_EraseAll", .Text = "STRmatChange EraseAll"}
+        Me.SPLT_ToeFS = New Elegant.Ui.SplitButton() With {.Name = "SPLT_ToeFS", .Text = "ToeFS"}
+        Me.PopupMenu53 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu53"}
+        Me.TOG_ToeFS_passive = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ToeFS_passive", .Text = "ToeFS passive"}
+        Me.TOG_ToeFS_Rotation = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ToeFS_Rotation", .Text = "ToeFS Rotation"}
+    End Sub
+
+    Private Sub InitializeComponentPart3()
+        Me.TOG_ToeFS_Length = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ToeFS_Length", .Text = "ToeFS Length"}
+        Me.SPLT_Basal = New Elegant.Ui.SplitButton() With {.Name = "SPLT_Basal", .Text = "Basal"}
+        Me.PopupMenu54 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu54"}
+        Me.TOG_BasalFS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_BasalFS", .Text = "BasalFS"}
+        Me.btnAddWallSurcharge2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddWallSurcharge2", .Text = "AddWallSurcharge2"}
+        Me.btnAddWallLineLoad2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddWallLineLoad2", .Text = "AddWallLineLoad2"}
+        Me.Separator75 = New Elegant.Ui.Separator() With {.Name = "Separator75"}
+        Me.btnDrawMoment2 = New Elegant.Ui.ToggleButton() With {.Name = "btnDrawMoment2", .Text = "DrawMoment2"}
+        Me.btnAddPrescribed2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddPrescribed2", .Text = "AddPrescribed2"}
+        Me.Separator77 = New Elegant.Ui.Separator() With {.Name = "Separator77"}
+        Me.btnAddBuilding2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddBuilding2", .Text = "AddBuilding2"}
+        Me.btnDrawFooting2 = New Elegant.Ui.ToggleButton() With {.Name = "btnDrawFooting2", .Text = "DrawFooting2"}
+        Me.btnAdd3Dsurcharge = New Elegant.Ui.ToggleButton() With {.Name = "btnAdd3Dsurcharge", .Text = "Add3Dsurcharge"}
+        Me.Panel2 = New Elegant.Ui.Panel() With {.Name = "Panel2"}
+        Me.Panel1 = New Elegant.Ui.Panel() With {.Name = "Panel1"}
+        Me.TabGeneral = New System.Windows.Forms.TabControl() With {.Name = "TabGeneral", .Dock = System.Windows.Forms.DockStyle.Fill}
+        Me.TabPage1 = New System.Windows.Forms.TabPage() With {.Name = "TabPage1", .Text = "TabPage1"}
+        Me.GRB_LowerViewDraw = New System.Windows.Forms.GroupBox() With {.Name = "GRB_LowerViewDraw", .Text = "LowerViewDraw", .Location = New System.Drawing.Point(3, 3)}
+        Me.TAB_TREEVIEW = New System.Windows.Forms.TabPage() With {.Name = "TAB_TREEVIEW", .Text = "TAB TREEVIEW"}
+        Me.ToolStrip2 = New System.Windows.Forms.ToolStrip() With {.Name = "ToolStrip2"}
+        Me.Tool_select2 = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_select2", .Text = "select2"}
+        Me.Tool_Erase2 = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Erase2", .Text = "Erase2"}
+        Me.Tool_Split2 = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Split2", .Text = "Split2"}
+        Me.Tool_Excavate2 = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Excavate2", .Text = "Excavate2"}
+        Me.Tool_Backfill2 = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Backfill2", .Text = "Backfill2"}
+        Me.ButtonGroup9 = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroup9"}
+        Me.CNTM_WallOptions = New Elegant.Ui.ContextMenu() With {.Name = "CNTM_WallOptions"}
+        Me.btn_Draw_Wall_Element_Left = New Elegant.Ui.Button() With {.Name = "btn_Draw_Wall_Element_Left", .Text = "Draw Wall Element Left"}
+        Me.btn_Draw_Wall_Element_Right = New Elegant.Ui.Button() With {.Name = "btn_Draw_Wall_Element_Right", .Text = "Draw Wall Element Right"}
+        Me.GRB_Locale = New System.Windows.Forms.GroupBox() With {.Name = "GRB_Locale", .Text = "Locale", .Location = New System.Drawing.Point(3, 3)}
+        Me.BTN_EstimateCost = New Elegant.Ui.Button() With {.Name = "BTN_EstimateCost", .Text = "EstimateCost"}
+        Me.RBTN_EditBoring2 = New Elegant.Ui.SplitButton() With {.Name = "RBTN_EditBoring2", .Text = "EditBoring2"}
+        Me.SeparatorCPT = New Elegant.Ui.Separator() With {.Name = "SeparatorCPT"}
+        Me.SeparatorLoadAdvanced = New Elegant.Ui.Separator() With {.Name = "SeparatorLoadAdvanced"}
+        Me.RBTN_ElasticLoadOoptions2 = New Elegant.Ui.Button() With {.Name = "RBTN_ElasticLoadOoptions2", .Text = "ElasticLoadOoptions2"}
+        Me.editEditWall1 = New Elegant.Ui.SplitButton() With {.Name = "editEditWall1", .Text = "editEditWall1"}
+        Me.PopupMenu58 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu58"}
+        Me.TOG_AddLeftWallBeam = New Elegant.Ui.ToggleButton() With {.Name = "TOG_AddLeftWallBeam", .Text = "AddLeftWallBeam"}
+        Me.btnEditWall2B = New Elegant.Ui.SplitButton() With {.Name = "btnEditWall2B", .Text = "EditWall2B"}
+        Me.PopupMenu59 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu59"}
+        Me.TOG_AddRightWallbeam = New Elegant.Ui.ToggleButton() With {.Name = "TOG_AddRightWallbeam", .Text = "AddRightWallbeam"}
+        Me.Separator1 = New Elegant.Ui.Separator() With {.Name = "Separator1"}
+        Me.BTN_EditLoadCombs = New Elegant.Ui.Button() With {.Name = "BTN_EditLoadCombs", .Text = "EditLoadCombs"}
+        Me.BTN_LoadCombAssign = New Elegant.Ui.Button() With {.Name = "BTN_LoadCombAssign", .Text = "LoadCombAssign"}
+        Me.RibbonDrop_WaterMode = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_WaterMode", .Text = "WaterMode"}
+        Me.Separator76 = New Elegant.Ui.Separator() With {.Name = "Separator76"}
+        Me.Separator78 = New Elegant.Ui.Separator() With {.Name = "Separator78"}
+        Me.RDROP_AutoTB = New Elegant.Ui.DropDown() With {.Name = "RDROP_AutoTB", .Text = "RDROP AutoTB"}
+        Me.RibbonDrop_SCODE = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_SCODE", .Text = "SCODE"}
+        Me.PopupMenu5 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu5"}
+        Me.RBTM_SCODE_None = New Elegant.Ui.Button() With {.Name = "RBTM_SCODE_None", .Text = "SCODE None"}
+        Me.Separator9 = New Elegant.Ui.Separator() With {.Name = "Separator9"}
+        Me.BTN_SelectSoilCode = New Elegant.Ui.Button() With {.Name = "BTN_SelectSoilCode", .Text = "SelectSoilCode"}
+        Me.Separator20 = New Elegant.Ui.Separator() With {.Name = "Separator20"}
+        Me.RBTM_SCODE_EUR1 = New Elegant.Ui.Button() With {.Name = "RBTM_SCODE_EUR1", .Text = "SCODE EUR1"}
+        Me.RBTM_SCODE_EUR2 = New Elegant.Ui.Button() With {.Name = "RBTM_SCODE_EUR2", .Text = "SCODE EUR2"}
+        Me.Separator10 = New Elegant.Ui.Separator() With {.Name = "Separator10"}
+        Me.RBTM_SCODE_ITA1 = New Elegant.Ui.Button() With {.Name = "RBTM_SCODE_ITA1", .Text = "SCODE ITA1"}
+        Me.RBTM_SCODE_ITA2 = New Elegant.Ui.Button() With {.Name = "RBTM_SCODE_ITA2", .Text = "SCODE ITA2"}
+        Me.RBTM_SCODE_ITA3 = New Elegant.Ui.Button() With {.Name = "RBTM_SCODE_ITA3", .Text = "SCODE ITA3"}
+        Me.RBTM_SCODE_ITA5 = New Elegant.Ui.Button() With {.Name = "RBTM_SCODE_ITA5", .Text = "SCODE ITA5"}
+        Me.Separator11 = New Elegant.Ui.Separator() With {.Name = "Separator11"}
+        Me.RBTM_SCODE_UseMulti = New Elegant.Ui.Button() With {.Name = "RBTM_SCODE_UseMulti", .Text = "SCODE UseMulti"}
+        Me.Separator21 = New Elegant.Ui.Separator() With {.Name = "Separator21"}
+        Me.BTN_CurrentSoilCodeSettings = New Elegant.Ui.Button() With {.Name = "BTN_CurrentSoilCodeSettings", .Text = "CurrentSoilCodeSettings"}
+        Me.BTN_SCODES_GEN_PEN_DOT = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_PEN_DOT", .Text = "SCODES GEN PEN DOT"}
+        Me.Separator79 = New Elegant.Ui.Separator() With {.Name = "Separator79"}
+        Me.BTN_OptimizeAll = New Elegant.Ui.Button() With {.Name = "BTN_OptimizeAll", .Text = "OptimizeAll"}
+        Me.BTN_ImportABIM = New Elegant.Ui.Button() With {.Name = "BTN_ImportABIM", .Text = "ImportABIM"}
+        Me.RBTN_Hoop_Force = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Hoop_Force", .Text = "Hoop Force"}
+        Me.RBTM_STR_Standard_4 = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_4", .Text = "STR Standard 4"}
+        Me.BTN_SaveAsVersion2012 = New Elegant.Ui.Button() With {.Name = "BTN_SaveAsVersion2012", .Text = "SaveAsVersion2012"}
+        Me.BTN_StageCalculations = New Elegant.Ui.Button() With {.Name = "BTN_StageCalculations", .Text = "StageCalculations"}
+        Me.DRP_STAGES_DEL = New Elegant.Ui.DropDown() With {.Name = "DRP_STAGES_DEL", .Text = "STAGES DEL"}
+        Me.PopupMenu60 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu60"}
+        Me.BTN_Stage_Delete = New Elegant.Ui.Button() With {.Name = "BTN_Stage_Delete", .Text = "Stage Delete"}
+        Me.BTN_Stage_Insert = New Elegant.Ui.Button() With {.Name = "BTN_Stage_Insert", .Text = "Stage Insert"}
+        Me.BTN_Stage_Copy = New Elegant.Ui.Button() With {.Name = "BTN_Stage_Copy", .Text = "Stage Copy"}
+        Me.BTN_Stage_Paste = New Elegant.Ui.Button() With {.Name = "BTN_Stage_Paste", .Text = "Stage Paste"}
+        Me.btnSoilTypes2 = New Elegant.Ui.SplitButton() With {.Name = "btnSoilTypes2", .Text = "SoilTypes2"}
+        Me.BTN_SoilChangeCommands = New Elegant.Ui.Button() With {.Name = "BTN_SoilChangeCommands", .Text = "SoilChangeCommands"}
+        Me.Separator80 = New Elegant.Ui.Separator() With {.Name = "Separator80"}
+        Me.DropDown2 = New Elegant.Ui.DropDown() With {.Name = "DropDown2", .Text = "DropDown2"}
+        Me.PopupMenu61 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu61"}
+        Me.Separator83 = New Elegant.Ui.Separator() With {.Name = "Separator83"}
+        Me.BTN_EditWall2 = New Elegant.Ui.Button() With {.Name = "BTN_EditWall2", .Text = "EditWall2"}
+        Me.Separator82 = New Elegant.Ui.Separator() With {.Name = "Separator82"}
+        Me.BTN_EditTiebacks2 = New Elegant.Ui.Button() With {.Name = "BTN_EditTiebacks2", .Text = "EditTiebacks2"}
+        Me.BTN_EditStruts2 = New Elegant.Ui.Button() With {.Name = "BTN_EditStruts2", .Text = "EditStruts2"}
+        Me.BTN_EditSlabs2 = New Elegant.Ui.Button() With {.Name = "BTN_EditSlabs2", .Text = "EditSlabs2"}
+        Me.BTN_EditHelical2 = New Elegant.Ui.Button() With {.Name = "BTN_EditHelical2", .Text = "EditHelical2"}
+        Me.BTN_EditWales2 = New Elegant.Ui.Button() With {.Name = "BTN_EditWales2", .Text = "EditWales2"}
+        Me.Separator81 = New Elegant.Ui.Separator() With {.Name = "Separator81"}
+        Me.BTN_EditMaterials2 = New Elegant.Ui.Button() With {.Name = "BTN_EditMaterials2", .Text = "EditMaterials2"}
+        Me.Separator2 = New Elegant.Ui.Separator() With {.Name = "Separator2"}
+        Me.BTN_SLP_SUR_AUTO = New Elegant.Ui.Button() With {.Name = "BTN_SLP_SUR_AUTO", .Text = "SLP SUR AUTO"}
+        Me.Tab3D = New System.Windows.Forms.TabPage() With {.Name = "Tab3D", .Text = "Tab3D"}
+        Me.TREE_3D = New System.Windows.Forms.TreeView() With {.Name = "TREE_3D", .Dock = System.Windows.Forms.DockStyle.Fill}
+        Me.GRB_3DWiz = New System.Windows.Forms.GroupBox() With {.Name = "GRB_3DWiz", .Text = "3DWiz", .Location = New System.Drawing.Point(3, 3)}
+        Me.Separator3 = New Elegant.Ui.Separator() With {.Name = "Separator3"}
+        Me.BTN_WaleSections = New Elegant.Ui.Button() With {.Name = "BTN_WaleSections", .Text = "WaleSections"}
+        Me.TOG_ADD_3DSTRUT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ADD_3DSTRUT", .Text = "ADD 3DSTRUT"}
+        Me.BTN_Calculate3D_Frames = New Elegant.Ui.Button() With {.Name = "BTN_Calculate3D_Frames", .Text = "Calculate3D Frames"}
+        Me.BTN_Refresh3Dsupports = New Elegant.Ui.Button() With {.Name = "BTN_Refresh3Dsupports", .Text = "Refresh3Dsupports"}
+        Me.TOG_ADD_3DANCHOR = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ADD_3DANCHOR", .Text = "ADD 3DANCHOR"}
+        Me.SPL_CodeOptions = New Elegant.Ui.SplitButton() With {.Name = "SPL_CodeOptions", .Text = "SPL CodeOptions"}
+        Me.PopupMenu62 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu62"}
+        Me.TOG_BlackWhite3D = New Elegant.Ui.ToggleButton() With {.Name = "TOG_BlackWhite3D", .Text = "BlackWhite3D"}
+        Me.BTN_3DExplode = New Elegant.Ui.Button() With {.Name = "BTN_3DExplode", .Text = "3DExplode"}
+        Me.BTN_StartSettings = New Elegant.Ui.Button() With {.Name = "BTN_StartSettings", .Text = "StartSettings"}
+        Me.BTN_SCODES_GEN_CALTRANS_12 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_CALTRANS_12", .Text = "SCODES GEN CALTRANS 12"}
+        Me.Button5 = New Elegant.Ui.Button() With {.Name = "Button5", .Text = "Button5"}
+        Me.Separator8 = New Elegant.Ui.Separator() With {.Name = "Separator8"}
+        Me.BTN_SCODES_GEN_CALTRANS_12_MOD = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_CALTRANS_12_MOD", .Text = "SCODES GEN CALTRANS 12 MOD"}
+        Me.Separator50 = New Elegant.Ui.Separator() With {.Name = "Separator50"}
+        Me.Separator84 = New Elegant.Ui.Separator() With {.Name = "Separator84"}
+        Me.Separator38 = New Elegant.Ui.Separator() With {.Name = "Separator38"}
+        Me.RibbonDrop_DR_BelowSub = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_DR_BelowSub", .Text = "DR BelowSub"}
+        Me.DRP_BEAM_LEM = New Elegant.Ui.DropDown() With {.Name = "DRP_BEAM_LEM", .Text = "BEAM LEM"}
+        Me.PopupMenu63 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu63"}
+        Me.Separator85 = New Elegant.Ui.Separator() With {.Name = "Separator85"}
+        Me.BTN_LEM_Blum = New Elegant.Ui.Button() With {.Name = "BTN_LEM_Blum", .Text = "LEM Blum"}
+        Me.BTN_LEM_FHWA = New Elegant.Ui.Button() With {.Name = "BTN_LEM_FHWA", .Text = "LEM FHWA"}
+        Me.BTN_LEM_SIMPLE_SPAN_NEG = New Elegant.Ui.Button() With {.Name = "BTN_LEM_SIMPLE_SPAN_NEG", .Text = "LEM SIMPLE SPAN NEG"}
+        Me.BTN_WALL_NEG_MOMENT = New Elegant.Ui.Button() With {.Name = "BTN_WALL_NEG_MOMENT", .Text = "WALL NEG MOMENT"}
+        Me.RBTM_Drive_AdaptiveApparent = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_AdaptiveApparent", .Text = "Drive AdaptiveApparent"}
+        Me.RibbonGroup26 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup26", .Text = "RibbonGroup26"}
+        Me.Separator86 = New Elegant.Ui.Separator() With {.Name = "Separator86"}
+        Me.Separator87 = New Elegant.Ui.Separator() With {.Name = "Separator87"}
+        Me.BTN_IgnorePassiveOverDepth = New Elegant.Ui.Button() With {.Name = "BTN_IgnorePassiveOverDepth", .Text = "IgnorePassiveOverDepth"}
+        Me.RBTN_Kp_USER = New Elegant.Ui.Button() With {.Name = "RBTN_Kp_USER", .Text = "Kp USER"}
+        Me.BTN_Resist_PassiveSlope = New Elegant.Ui.Button() With {.Name = "BTN_Resist_PassiveSlope", .Text = "Resist PassiveSlope"}
+        Me.Separator89 = New Elegant.Ui.Separator() With {.Name = "Separator89"}
+        Me.Separator88 = New Elegant.Ui.Separator() With {.Name = "Separator88"}
+        Me.TOG_3D_SPLIT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_3D_SPLIT", .Text = "3D SPLIT"}
+        Me.BTN_3D_Refresh = New Elegant.Ui.Button() With {.Name = "BTN_3D_Refresh", .Text = "3D Refresh"}
+        Me.TOG_HideWallElementResults = New Elegant.Ui.ToggleButton() With {.Name = "TOG_HideWallElementResults", .Text = "HideWallElementResults"}
+        Me.TOG_ShowTiebackDims = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ShowTiebackDims", .Text = "ShowTiebackDims"}
+        Me.TOG_ShearStrength = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ShearStrength", .Text = "ShearStrength"}
+        Me.Separator91 = New Elegant.Ui.Separator() With {.Name = "Separator91"}
+        Me.Separator90 = New Elegant.Ui.Separator() With {.Name = "Separator90"}
+        Me.BTN_LEM_CT_SHORING_MANUAL = New Elegant.Ui.Button() With {.Name = "BTN_LEM_CT_SHORING_MANUAL", .Text = "LEM CT SHORING MANUAL"}
+        Me.RBTM_DR_Below_UserSlopes = New Elegant.Ui.Button() With {.Name = "RBTM_DR_Below_UserSlopes", .Text = "DR Below UserSlopes"}
+        Me.Separator92 = New Elegant.Ui.Separator() With {.Name = "Separator92"}
+        Me.BTN_DR_UserPressureBelowGrade_Edit = New Elegant.Ui.Button() With {.Name = "BTN_DR_UserPressureBelowGrade_Edit", .Text = "DR UserPressureBelowGrade Edit"}
+        Me.Separator93 = New Elegant.Ui.Separator() With {.Name = "Separator93"}
+        Me.Separator94 = New Elegant.Ui.Separator() With {.Name = "Separator94"}
+        Me.BTN_CALTRANS_SETTINGS = New Elegant.Ui.Button() With {.Name = "BTN_CALTRANS_SETTINGS", .Text = "CALTRANS SETTINGS"}
+        Me.SPLT_TEST_ActiveWedges = New Elegant.Ui.SplitButton() With {.Name = "SPLT_TEST_ActiveWedges", .Text = "TEST ActiveWedges"}
+        Me.PopupMenu64 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu64"}
+        Me.BTN_ActiveSearch2 = New Elegant.Ui.Button() With {.Name = "BTN_ActiveSearch2", .Text = "ActiveSearch2"}
+        Me.BTN_Test_AutoSearchPressures = New Elegant.Ui.Button() With {.Name = "BTN_Test_AutoSearchPressures", .Text = "Test AutoSearchPressures"}
+        Me.BTN_AutoThrustOptions = New Elegant.Ui.Button() With {.Name = "BTN_AutoThrustOptions", .Text = "AutoThrustOptions"}
+        Me.BTN_PassiveSearch2 = New Elegant.Ui.Button() With {.Name = "BTN_PassiveSearch2", .Text = "PassiveSearch2"}
+        Me.Separator71 = New Elegant.Ui.Separator() With {.Name = "Separator71"}
+        Me.TOG_Show_Ka_Kp_Searches = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Show_Ka_Kp_Searches", .Text = "Show Ka Kp Searches"}
+        Me.MNU_AddNewLinkedSectionToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "MNU_AddNewLinkedSectionToolStripMenuItem", .Text = "AddNewLinkedSection"}
+        Me.BTN_DXF = New Elegant.Ui.Button() With {.Name = "BTN_DXF", .Text = "DXF"}
+        Me.DRP_EQ_Mode_TwoWalls = New Elegant.Ui.DropDown() With {.Name = "DRP_EQ_Mode_TwoWalls", .Text = "EQ Mode TwoWalls"}
+        Me.PopupMenu65 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu65"}
+        Me.TOG_EQ_2_AUTO = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EQ_2_AUTO", .Text = "EQ 2 AUTO"}
+        Me.TOG_EQ_2_LEFT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EQ_2_LEFT", .Text = "EQ 2 LEFT"}
+        Me.TOG_EQ_2RIGHT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EQ_2RIGHT", .Text = "EQ 2RIGHT"}
+        Me.SPLT_NL_Arching = New Elegant.Ui.SplitButton() With {.Name = "SPLT_NL_Arching", .Text = "NL Arching"}
+        Me.PopupMenu66 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu66"}
+        Me.TOG_NL_ARCH_YES = New Elegant.Ui.ToggleButton() With {.Name = "TOG_NL_ARCH_YES", .Text = "NL ARCH YES"}
+        Me.TOG_NL_ARCH_NO = New Elegant.Ui.ToggleButton() With {.Name = "TOG_NL_ARCH_NO", .Text = "NL ARCH NO"}
+        Me.Separator95 = New Elegant.Ui.Separator() With {.Name = "Separator95"}
+        Me.TOG_WallDeltaDifferentDrive1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_WallDeltaDifferentDrive1", .Text = "WallDeltaDifferentDrive1"}
+        Me.TOG_WallDeltaDifferentDrive2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_WallDeltaDifferentDrive2", .Text = "WallDeltaDifferentDrive2"}
+        Me.Separator96 = New Elegant.Ui.Separator() With {.Name = "Separator96"}
+        Me.PAN_WALL_DELTA_DRIVE1 = New Elegant.Ui.Panel() With {.Name = "PAN_WALL_DELTA_DRIVE1"}
+        Me.RTXT_Wall1_Ddrive = New Elegant.Ui.TextBox() With {.Name = "RTXT_Wall1_Ddrive"}
+        Me.PAN_WALL_DELTA_DRIVE2 = New Elegant.Ui.Panel() With {.Name = "PAN_WALL_DELTA_DRIVE2"}
+        Me.RTXT_Wall2_Drive = New Elegant.Ui.TextBox() With {.Name = "RTXT_Wall2_Drive"}
+        Me.LAB_WALL1_DELTA = New Elegant.Ui.Label() With {.Name = "LAB_WALL1_DELTA", .Text = "WALL1 DELTA"}
+        Me.LAB_WALL2_DELTA = New Elegant.Ui.Label() With {.Name = "LAB_WALL2_DELTA", .Text = "WALL2 DELTA"}
+        Me.Separator97 = New Elegant.Ui.Separator() With {.Name = "Separator97"}
+        Me.TOG_UseRowesMethod = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UseRowesMethod", .Text = "UseRowesMethod"}
+        Me.SPLT_THRUST = New Elegant.Ui.SplitButton() With {.Name = "SPLT_THRUST", .Text = "THRUST"}
+        Me.PopupMenu67 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu67"}
+        Me.TOG_THRUST_AUTO = New Elegant.Ui.ToggleButton() With {.Name = "TOG_THRUST_AUTO", .Text = "THRUST AUTO"}
+        Me.TOG_THRUST_MANUAL = New Elegant.Ui.ToggleButton() With {.Name = "TOG_THRUST_MANUAL", .Text = "THRUST MANUAL"}
+        Me.TOG_THRUST_USER = New Elegant.Ui.ToggleButton() With {.Name = "TOG_THRUST_USER", .Text = "THRUST USER"}
+        Me.RBTM_STR_Standard_5 = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_5", .Text = "STR Standard 5"}
+        Me.BTN_DXF2 = New Elegant.Ui.Button() With {.Name = "BTN_DXF2", .Text = "DXF2"}
+        Me.BTN_TEST_ACTIVE_CUSTOM = New Elegant.Ui.Button() With {.Name = "BTN_TEST_ACTIVE_CUSTOM", .Text = "TEST ACTIVE CUSTOM"}
+        Me.Separator98 = New Elegant.Ui.Separator() With {.Name = "Separator98"}
+        Me.BTN_SheetPileCorrosion = New Elegant.Ui.Button() With {.Name = "BTN_SheetPileCorrosion", .Text = "SheetPileCorrosion"}
+        Me.TOG_SLOPE_AUTO_SETLEFT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_AUTO_SETLEFT", .Text = "SLOPE AUTO SETLEFT"}
+        Me.TOG_SLOPE_AUTO_SETRIGHT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_AUTO_SETRIGHT", .Text = "SLOPE AUTO SETRIGHT"}
+        Me.BTN_HydStruts = New Elegant.Ui.Button() With {.Name = "BTN_HydStruts", .Text = "HydStruts"}
+        Me.BTN_Drive_KaKo = New Elegant.Ui.Button() With {.Name = "BTN_Drive_KaKo", .Text = "Drive KaKo"}
+        Me.RBTM_Water_Balance = New Elegant.Ui.Button() With {.Name = "RBTM_Water_Balance", .Text = "Water Balance"}
+        Me.BTN_CODEMODE_ASD1989 = New Elegant.Ui.Button() With {.Name = "BTN_CODEMODE_ASD1989", .Text = "CODEMODE ASD1989"}
+        Me.BTN_TEST_PASSIVE_CUSTOM = New Elegant.Ui.Button() With {.Name = "BTN_TEST_PASSIVE_CUSTOM", .Text = "TEST PASSIVE CUSTOM"}
+        Me.RBTN_Results_SHapparent = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_SHapparent", .Text = "Results SHapparent"}
+        Me.Separator99 = New Elegant.Ui.Separator() With {.Name = "Separator99"}
+        Me.TOG_Drive_Use3D = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Drive_Use3D", .Text = "Drive Use3D"}
+        Me.BTN_3D_PressureSearchOptions = New Elegant.Ui.Button() With {.Name = "BTN_3D_PressureSearchOptions", .Text = "3D PressureSearchOptions"}
+        Me.Separator100 = New Elegant.Ui.Separator() With {.Name = "Separator100"}
+        Me.TOG_3D_PassWedge = New Elegant.Ui.ToggleButton() With {.Name = "TOG_3D_PassWedge", .Text = "3D PassWedge"}
+        Me.Separator101 = New Elegant.Ui.Separator() With {.Name = "Separator101"}
+        Me.TOG_UpdateSu = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UpdateSu", .Text = "UpdateSu"}
+        Me.TXT_ToeMinFS_CANT = New Elegant.Ui.TextBox() With {.Name = "TXT_ToeMinFS_CANT"}
+        Me.BTN_HydWaleSections = New Elegant.Ui.Button() With {.Name = "BTN_HydWaleSections", .Text = "HydWaleSections"}
+        Me.BTN_DRIVE_KaMULT = New Elegant.Ui.Button() With {.Name = "BTN_DRIVE_KaMULT", .Text = "DRIVE KaMULT"}
+        Me.Separator102 = New Elegant.Ui.Separator() With {.Name = "Separator102"}
+        Me.RBTM_Water_BalanceThick = New Elegant.Ui.Button() With {.Name = "RBTM_Water_BalanceThick", .Text = "Water BalanceThick"}
+        Me.Separator103 = New Elegant.Ui.Separator() With {.Name = "Separator103"}
+        Me.Separator104 = New Elegant.Ui.Separator() With {.Name = "Separator104"}
+        Me.RBTM_Drained_TOTALSTRESS = New Elegant.Ui.Button() With {.Name = "RBTM_Drained_TOTALSTRESS", .Text = "Drained TOTALSTRESS"}
+        Me.Separator105 = New Elegant.Ui.Separator() With {.Name = "Separator105"}
+        Me.TOG_NetWaterPressures = New Elegant.Ui.ToggleButton() With {.Name = "TOG_NetWaterPressures", .Text = "NetWaterPressures"}
+        Me.ButtonGenerateTriangles = New System.Windows.Forms.Button() With {.Name = "ButtonGenerateTriangles", .Text = "ButtonGenerateTriangles", .Location = New System.Drawing.Point(3, 3)}
+        Me.TOG_SLP_ANAL_ORDINARY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLP_ANAL_ORDINARY", .Text = "SLP ANAL ORDINARY"}
+        Me.RBTN_Results_ShTotal = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_ShTotal", .Text = "Results ShTotal"}
+        Me.Separator106 = New Elegant.Ui.Separator() With {.Name = "Separator106"}
+        Me.BTN_SLP_CENTER_PT_LOW_SUPPORT = New Elegant.Ui.Button() With {.Name = "BTN_SLP_CENTER_PT_LOW_SUPPORT", .Text = "SLP CENTER PT LOW SUPPORT"}
+        Me.BTN_SLP_CENTER_PT_LOW_SUPPORT_R = New Elegant.Ui.Button() With {.Name = "BTN_SLP_CENTER_PT_LOW_SUPPORT_R", .Text = "SLP CENTER PT LOW SUPPORT R"}
+        Me.SPLT_TIEBACK_STR_MODE = New Elegant.Ui.SplitButton() With {.Name = "SPLT_TIEBACK_STR_MODE", .Text = "TIEBACK STR MODE"}
+        Me.PopupMenu68 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu68"}
+        Me.TOG_TB_STR_DEFAULT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TB_STR_DEFAULT", .Text = "TB STR DEFAULT"}
+        Me.TOG_TB_STR_Custom = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TB_STR_Custom", .Text = "TB STR Custom"}
+        Me.TOG_TB_STR_CODE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TB_STR_CODE", .Text = "TB STR CODE"}
+        Me.ButtonGenerateHoloLink = New System.Windows.Forms.Button() With {.Name = "ButtonGenerateHoloLink", .Text = "ButtonGenerateHoloLink", .Location = New System.Drawing.Point(3, 29)}
+        Me.TOG_ShowSPT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ShowSPT", .Text = "ShowSPT"}
+        Me.Separator74 = New Elegant.Ui.Separator() With {.Name = "Separator74"}
+        Me.BTN_Est_FromSPT = New Elegant.Ui.Button() With {.Name = "BTN_Est_FromSPT", .Text = "Est FromSPT"}
+        Me.RBTM_STR_Standard_6 = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_6", .Text = "STR Standard 6"}
+        Me.TOG_FS_embed_Circ = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FS_embed_Circ", .Text = "FS embed Circ"}
+        Me.BTN_Settle3D = New Elegant.Ui.Button() With {.Name = "BTN_Settle3D", .Text = "Settle3D"}
+        Me.BTN_DamageSettings = New Elegant.Ui.Button() With {.Name = "BTN_DamageSettings", .Text = "DamageSettings"}
+        Me.PAN_SPEECH = New System.Windows.Forms.Panel() With {.Name = "PAN_SPEECH", .Location = New System.Drawing.Point(3, 55)}
+        Me.TOG_Speech = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Speech", .Text = "Speech"}
+        Me.TXT_Speech = New System.Windows.Forms.TextBox() With {.Name = "TXT_Speech", .Location = New System.Drawing.Point(3, 3)}
+        Me.BTN_Drive_GermanEAB = New Elegant.Ui.Button() With {.Name = "BTN_Drive_GermanEAB", .Text = "Drive GermanEAB"}
+        Me.SPL_BORING_SHOW = New Elegant.Ui.SplitButton() With {.Name = "SPL_BORING_SHOW", .Text = "SPL BORING SHOW"}
+        Me.PopupMenu46 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu46"}
+        Me.BTN_BOR_EXACT = New Elegant.Ui.Button() With {.Name = "BTN_BOR_EXACT", .Text = "BOR EXACT"}
+        Me.BTN_BOR_SIDE = New Elegant.Ui.Button() With {.Name = "BTN_BOR_SIDE", .Text = "BOR SIDE"}
+        Me.BTN_BOR_SIDE_TABLE = New Elegant.Ui.Button() With {.Name = "BTN_BOR_SIDE_TABLE", .Text = "BOR SIDE TABLE"}
+        Me.BTN_GenHoloItems = New Elegant.Ui.Button() With {.Name = "BTN_GenHoloItems", .Text = "GenHoloItems"}
+        Me.TOG_CNmethodStiffness = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CNmethodStiffness", .Text = "CNmethodStiffness"}
+        Me.Panel13 = New Elegant.Ui.Panel() With {.Name = "Panel13"}
+        Me.Panel14 = New Elegant.Ui.Panel() With {.Name = "Panel14"}
+        Me.Panel15 = New Elegant.Ui.Panel() With {.Name = "Panel15"}
+        Me.Panel16 = New Elegant.Ui.Panel() With {.Name = "Panel16"}
+        Me.Panel17 = New Elegant.Ui.Panel() With {.Name = "Panel17"}
+        Me.RibbonContextualTabGroup1 = New Elegant.Ui.RibbonContextualTabGroup() With {.Name = "RibbonContextualTabGroup1"}
+        Me.RibbonGroupFEM = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupFEM", .Text = "FEM"}
+        Me.TOG_FEM_Uwater = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_Uwater", .Text = "FEM Uwater"}
+        Me.TOG_FEM_WaterH = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_WaterH", .Text = "FEM WaterH"}
+        Me.TOG_FEM_SVT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_SVT", .Text = "FEM SVT"}
+        Me.TOG_FEM_SVE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_SVE", .Text = "FEM SVE"}
+        Me.TOG_FEM_MESH = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_MESH", .Text = "FEM MESH"}
+        Me.RibbonTabPage3 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage3", .Text = "RibbonTabPage3"}
+        Me.RibbonTabPage4 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage4", .Text = "RibbonTabPage4"}
+        Me.RibbonTabPage8 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage8", .Text = "RibbonTabPage8"}
+        Me.TOG_FEM_ShE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_ShE", .Text = "FEM ShE"}
+        Me.TOG_FEM_SHEAR = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_SHEAR", .Text = "FEM SHEAR"}
+        Me.TOG_FEM_DX = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_DX", .Text = "FEM DX"}
+        Me.TOG_FEM_DZ = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_DZ", .Text = "FEM DZ"}
+        Me.SeparatorFEM = New Elegant.Ui.Separator() With {.Name = "SeparatorFEM"}
+        Me.RBTM_Analysis_FEM = New Elegant.Ui.Button() With {.Name = "RBTM_Analysis_FEM", .Text = "Analysis FEM"}
+        Me.RBTM_Analysis_FEM_LEM = New Elegant.Ui.Button() With {.Name = "RBTM_Analysis_FEM_LEM", .Text = "Analysis FEM LEM"}
+        Me.Separator107 = New Elegant.Ui.Separator() With {.Name = "Separator107"}
+        Me.TOG_TOE_FS_UseTipResistance = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TOE_FS_UseTipResistance", .Text = "TOE FS UseTipResistance"}
+        Me.BTN_OPT_SUPPORT_LOCATIONS = New Elegant.Ui.Button() With {.Name = "BTN_OPT_SUPPORT_LOCATIONS", .Text = "OPT SUPPORT LOCATIONS"}
+        Me.RBTM_RES_D_DM72 = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_DM72", .Text = "RES D DM72"}
+        Me.RBTM_RES_D2_DM72 = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D2_DM72", .Text = "RES D2 DM72"}
+        Me.Separator108 = New Elegant.Ui.Separator() With {.Name = "Separator108"}
+        Me.TOG_FS_TIP_WEDGE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FS_TIP_WEDGE", .Text = "FS TIP WEDGE"}
+        Me.TOG_FE_DEFORMED_MESH = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FE_DEFORMED_MESH", .Text = "FE DEFORMED MESH"}
+        Me.TOG_FE_YIELD_POINTS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FE_YIELD_POINTS", .Text = "FE YIELD POINTS"}
+        Me.BTN_CheckUpdates = New Elegant.Ui.Button() With {.Name = "BTN_CheckUpdates", .Text = "CheckUpdates"}
+        Me.RBTM_STR_Standard_1_CAN = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_1_CAN", .Text = "STR Standard 1 CAN"}
+        Me.SeparatorDM = New Elegant.Ui.Separator() With {.Name = "SeparatorDM"}
+        Me.BTN_ImpactLoads = New Elegant.Ui.Button() With {.Name = "BTN_ImpactLoads", .Text = "ImpactLoads"}
+        Me.BTN_ViewInHoloDeepEX = New Elegant.Ui.Button() With {.Name = "BTN_ViewInHoloDeepEX", .Text = "ViewInHoloDeepEX"}
+        Me.BTN_GetHoloDeepEX = New Elegant.Ui.Button() With {.Name = "BTN_GetHoloDeepEX", .Text = "GetHoloDeepEX"}
+        Me.TOG_3D_SECTIONS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_3D_SECTIONS", .Text = "3D SECTIONS"}
+        Me.CNTM_Right_3D = New System.Windows.Forms.ContextMenuStrip() With {.Name = "CNTM_Right_3D"}
+        Me.CNTM_R3D_ADD = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "CNTM_R3D_ADD", .Text = "R3D ADD"}
+        Me.CNTM_R3D_DELETE = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "CNTM_R3D_DELETE", .Text = "R3D DELETE"}
+        Me.CNTM_R3D_ACT = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "CNTM_R3D_ACT", .Text = "R3D ACT"}
+        Me.CNTM_R3D_DEACT = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "CNTM_R3D_DEACT", .Text = "R3D DEACT"}
+        Me.Separator109 = New Elegant.Ui.Separator() With {.Name = "Separator109"}
+        Me.TOG_EQ_ActiveCFS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EQ_ActiveCFS", .Text = "EQ ActiveCFS"}
+        Me.TOG_SLP_USERAUTOSTART = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLP_USERAUTOSTART", .Text = "SLP USERAUTOSTART"}
+        Me.TOG_SLP_DRAW_USERAUTOSTART = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLP_DRAW_USERAUTOSTART", .Text = "SLP DRAW USERAUTOSTART"}
+        Me.TOG_EQ_MO_TO_ROCK = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EQ_MO_TO_ROCK", .Text = "EQ MO TO ROCK"}
+        Me.BTN_MinDrivingPressures = New Elegant.Ui.Button() With {.Name = "BTN_MinDrivingPressures", .Text = "MinDrivingPressures"}
+        Me.DRP_3D_DRAW = New Elegant.Ui.DropDown() With {.Name = "DRP_3D_DRAW", .Text = "3D DRAW"}
+        Me.PopupMenu69 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu69"}
+        Me.TOG_DRAW_3D_WALESTRUTCONFIG = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_3D_WALESTRUTCONFIG", .Text = "DRAW 3D WALESTRUTCONFIG"}
+        Me.TOG_DRAW_3D_PERIMETER = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_3D_PERIMETER", .Text = "DRAW 3D PERIMETER"}
+        Me.TOG_3D_SNAP = New Elegant.Ui.ToggleButton() With {.Name = "TOG_3D_SNAP", .Text = "3D SNAP"}
+        Me.BTN_Calc3D_Settings = New Elegant.Ui.Button() With {.Name = "BTN_Calc3D_Settings", .Text = "Calc3D Settings"}
+        Me.BTN_Drive_WMATA = New Elegant.Ui.Button() With {.Name = "BTN_Drive_WMATA", .Text = "Drive WMATA"}
+        Me.Separator110 = New Elegant.Ui.Separator() With {.Name = "Separator110"}
+        Me.BTN_LEM_WMATA = New Elegant.Ui.Button() With {.Name = "BTN_LEM_WMATA", .Text = "LEM WMATA"}
+        Me.MNU_UseRightWall = New Elegant.Ui.SplitButton() With {.Name = "MNU_UseRightWall", .Text = "UseRightWall"}
+        Me.PopupMenu70 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu70"}
+        Me.BTN_ADD_WALLRIGHT = New Elegant.Ui.Button() With {.Name = "BTN_ADD_WALLRIGHT", .Text = "ADD WALLRIGHT"}
+        Me.BTN_DELETE_WALL_RIGHT = New Elegant.Ui.Button() With {.Name = "BTN_DELETE_WALL_RIGHT", .Text = "DELETE WALL RIGHT"}
+        Me.Panel20 = New Elegant.Ui.Panel() With {.Name = "Panel20"}
+        Me.CBX_PileAnalysisProfile = New Elegant.Ui.ComboBox() With {.Name = "CBX_PileAnalysisProfile"}
+        Me.BTN_EditPileAnalysisProfile = New Elegant.Ui.Button() With {.Name = "BTN_EditPileAnalysisProfile", .Text = "EditPileAnalysisProfile"}
+        Me.Separator111 = New Elegant.Ui.Separator() With {.Name = "Separator111"}
+        Me.BTN_ResetSurface3D_Anchors = New Elegant.Ui.Button() With {.Name = "BTN_ResetSurface3D_Anchors", .Text = "ResetSurface3D Anchors"}
+        Me.Separator112 = New Elegant.Ui.Separator() With {.Name = "Separator112"}
+        Me.BTN_FEM_OPT = New Elegant.Ui.Button() With {.Name = "BTN_FEM_OPT", .Text = "FEM OPT"}
+        Me.Separator113 = New Elegant.Ui.Separator() With {.Name = "Separator113"}
+        Me.TOG_FS_ROT_NETMETHOD = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FS_ROT_NETMETHOD", .Text = "FS ROT NETMETHOD"}
+        Me.Separator114 = New Elegant.Ui.Separator() With {.Name = "Separator114"}
+        Me.Separator115 = New Elegant.Ui.Separator() With {.Name = "Separator115"}
+        Me.BTN_PassiveSofteningOpt = New Elegant.Ui.Button() With {.Name = "BTN_PassiveSofteningOpt", .Text = "PassiveSofteningOpt"}
+        Me.TOG_ADD_TRAIN_LOAD = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ADD_TRAIN_LOAD", .Text = "ADD TRAIN LOAD"}
+        Me.TOG_FEM_Uexcess = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_Uexcess", .Text = "FEM Uexcess"}
+        Me.Separator116 = New Elegant.Ui.Separator() With {.Name = "Separator116"}
+        Me.BTN_EditBearingPlates = New Elegant.Ui.Button() With {.Name = "BTN_EditBearingPlates", .Text = "EditBearingPlates"}
+        Me.TimerVoice = New System.Windows.Forms.Timer() With {.Name = "TimerVoice"}
+        Me.BTN_SteppedWalls_Opt = New Elegant.Ui.Button() With {.Name = "BTN_SteppedWalls_Opt", .Text = "SteppedWalls Opt"}
+        Me.Separator117 = New Elegant.Ui.Separator() With {.Name = "Separator117"}
+        Me.BTN_RollerLoads = New Elegant.Ui.Button() With {.Name = "BTN_RollerLoads", .Text = "RollerLoads"}
+        Me.BTN_FEM_STAGE_OPTIONS = New Elegant.Ui.Button() With {.Name = "BTN_FEM_STAGE_OPTIONS", .Text = "FEM STAGE OPTIONS"}
+        Me.DRP_Opt3D = New Elegant.Ui.DropDown() With {.Name = "DRP_Opt3D", .Text = "Opt3D"}
+        Me.PopupMenu71 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu71"}
+        Me.BTN_OptSTRUTS3D_Exist = New Elegant.Ui.Button() With {.Name = "BTN_OptSTRUTS3D_Exist", .Text = "OptSTRUTS3D Exist"}
+        Me.Separator118 = New Elegant.Ui.Separator() With {.Name = "Separator118"}
+        Me.BTN_Move3Dlevel = New Elegant.Ui.Button() With {.Name = "BTN_Move3Dlevel", .Text = "Move3Dlevel"}
+        Me.Separator119 = New Elegant.Ui.Separator() With {.Name = "Separator119"}
+        Me.BTN_3D_RENAME_STRUTS_WALERS = New Elegant.Ui.Button() With {.Name = "BTN_3D_RENAME_STRUTS_WALERS", .Text = "3D RENAME STRUTS WALERS"}
+        Me.Separator120 = New Elegant.Ui.Separator() With {.Name = "Separator120"}
+        Me.BTN_3D_ActivatePreviousStage = New Elegant.Ui.Button() With {.Name = "BTN_3D_ActivatePreviousStage", .Text = "3D ActivatePreviousStage"}
+        Me.BTN_3D_DeactivatePreviousStage = New Elegant.Ui.Button() With {.Name = "BTN_3D_DeactivatePreviousStage", .Text = "3D DeactivatePreviousStage"}
+        Me.Separator121 = New Elegant.Ui.Separator() With {.Name = "Separator121"}
+        Me.BTN_3D_ActivateNextStage = New Elegant.Ui.Button() With {.Name = "BTN_3D_ActivateNextStage", .Text = "3D ActivateNextStage"}
+        Me.BTN_3D_DeactNextStage = New Elegant.Ui.Button() With {.Name = "BTN_3D_DeactNextStage", .Text = "3D DeactNextStage"}
+        Me.Separator122 = New Elegant.Ui.Separator() With {.Name = "Separator122"}
+        Me.Separator123 = New Elegant.Ui.Separator() With {.Name = "Separator123"}
+        Me.BTN_3D_DeactivateCurrentStage = New Elegant.Ui.Button() With {.Name = "BTN_3D_DeactivateCurrentStage", .Text = "3D DeactivateCurrentStage"}
+        Me.BTN_3D_ActivateCurrentStage = New Elegant.Ui.Button() With {.Name = "BTN_3D_ActivateCurrentStage", .Text = "3D ActivateCurrentStage"}
+        Me.Separator3DaddDel = New Elegant.Ui.Separator() With {.Name = "Separator3DaddDel"}
+        Me.BTN_3D_AddNewSupportLevel = New Elegant.Ui.Button() With {.Name = "BTN_3D_AddNewSupportLevel", .Text = "3D AddNewSupportLevel"}
+        Me.RBTM_Drive_TwoStepUser = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_TwoStepUser", .Text = "Drive TwoStepUser"}
+        Me.RBTM_Drive_NYC_DEP = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_NYC_DEP", .Text = "Drive NYC DEP"}
+        Me.BTN_BelowExcNYCDEP = New Elegant.Ui.Button() With {.Name = "BTN_BelowExcNYCDEP", .Text = "BelowExcNYCDEP"}
+        Me.BTN_TimberStrutSections = New Elegant.Ui.Button() With {.Name = "BTN_TimberStrutSections", .Text = "TimberStrutSections"}
+    End Sub
+
+    Private Sub InitializeComponentPart4()
+        Me.BTN_TimberWaleSections = New Elegant.Ui.Button() With {.Name = "BTN_TimberWaleSections", .Text = "TimberWaleSections"}
+        Me.Separator124 = New Elegant.Ui.Separator() With {.Name = "Separator124"}
+        Me.TOG_Wall1_General = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Wall1_General", .Text = "Wall1 General"}
+        Me.TOG_Wall1_Temporary = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Wall1_Temporary", .Text = "Wall1 Temporary"}
+        Me.TOG_Wall1_Permanent = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Wall1_Permanent", .Text = "Wall1 Permanent"}
+        Me.Separator125 = New Elegant.Ui.Separator() With {.Name = "Separator125"}
+        Me.TOG_Wall2_General = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Wall2_General", .Text = "Wall2 General"}
+        Me.TOG_Wall2_Temporary = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Wall2_Temporary", .Text = "Wall2 Temporary"}
+        Me.TOG_Wall2_Permanent = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Wall2_Permanent", .Text = "Wall2 Permanent"}
+        Me.Separator126 = New Elegant.Ui.Separator() With {.Name = "Separator126"}
+        Me.BTN_Duration = New Elegant.Ui.Button() With {.Name = "BTN_Duration", .Text = "Duration"}
+        Me.TOG_PartialConsolidation = New Elegant.Ui.ToggleButton() With {.Name = "TOG_PartialConsolidation", .Text = "PartialConsolidation"}
+        Me.TOG_DrawTiedown = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawTiedown", .Text = "DrawTiedown"}
+        Me.TOG_DrawPinColumn = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawPinColumn", .Text = "DrawPinColumn"}
+        Me.TOG_DrawSlabElem = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawSlabElem", .Text = "DrawSlabElem"}
+        Me.ToggleButton1 = New Elegant.Ui.ToggleButton() With {.Name = "ToggleButton1", .Text = "gleButton1"}
+        Me.TOG_DrawPileElem = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawPileElem", .Text = "DrawPileElem"}
+        Me.RTB_AutoITA_EQ = New Elegant.Ui.Button() With {.Name = "RTB_AutoITA_EQ", .Text = "RTB AutoITA EQ"}
+        Me.TOG_CANT_CALTRANS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CANT_CALTRANS", .Text = "CANT CALTRANS"}
+        Me.Separator127 = New Elegant.Ui.Separator() With {.Name = "Separator127"}
+        Me.TOG_DrawWallSegment3D = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawWallSegment3D", .Text = "DrawWallSegment3D"}
+        Me.TOG_DrawWaler3DonWallSeg = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawWaler3DonWallSeg", .Text = "DrawWaler3DonWallSeg"}
+        Me.BTN_AdvancedSoilEstimation = New Elegant.Ui.Button() With {.Name = "BTN_AdvancedSoilEstimation", .Text = "AdvancedSoilEstimation"}
+        Me.BTN_ViewStatSoil = New Elegant.Ui.Button() With {.Name = "BTN_ViewStatSoil", .Text = "ViewStatSoil"}
+        Me.SPLT_CPT = New Elegant.Ui.SplitButton() With {.Name = "SPLT_CPT", .Text = "CPT"}
+        Me.PopupMenu72 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu72"}
+        Me.TOG_CPT_qt2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CPT_qt2", .Text = "CPT qt2"}
+        Me.TOG_CPT_SBTn2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CPT_SBTn2", .Text = "CPT SBTn2"}
+        Me.TOG_CPT_fs2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CPT_fs2", .Text = "CPT fs2"}
+        Me.TOG_CPT_u22 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CPT_u22", .Text = "CPT u22"}
+        Me.SPLT_STATISTICAL_RES = New Elegant.Ui.SplitButton() With {.Name = "SPLT_STATISTICAL_RES", .Text = "STATISTICAL RES"}
+        Me.PopupMenu73 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu73"}
+        Me.Separator128 = New Elegant.Ui.Separator() With {.Name = "Separator128"}
+        Me.TOG_EST_DENSITY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EST_DENSITY", .Text = "EST DENSITY"}
+        Me.TOG_EST_FRICTION = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EST_FRICTION", .Text = "EST FRICTION"}
+        Me.TOG_EST_Su = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EST_Su", .Text = "EST Su"}
+        Me.TOG_EST_E = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EST_E", .Text = "EST E"}
+        Me.Separator129 = New Elegant.Ui.Separator() With {.Name = "Separator129"}
+        Me.TOG_EST_ShowPTvals = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EST_ShowPTvals", .Text = "EST ShowPTvals"}
+        Me.TOG_EST_SHOW_LEGEND = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EST_SHOW_LEGEND", .Text = "EST SHOW LEGEND"}
+        Me.TOG_EST_DR = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EST_DR", .Text = "EST DR"}
+        Me.TOG_EST_e50 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EST_e50", .Text = "EST e50"}
+        Me.TOG_EST_Kreese = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EST_Kreese", .Text = "EST Kreese"}
+        Me.TOG_OCR_EST = New Elegant.Ui.ToggleButton() With {.Name = "TOG_OCR_EST", .Text = "OCR EST"}
+        Me.TOG_EST_BONDS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EST_BONDS", .Text = "EST BONDS"}
+        Me.BTN_SOILEST_PLAN = New Elegant.Ui.Button() With {.Name = "BTN_SOILEST_PLAN", .Text = "SOILEST PLAN"}
+        Me.Separator130 = New Elegant.Ui.Separator() With {.Name = "Separator130"}
+        Me.BTN_Atterberg_limits = New Elegant.Ui.Button() With {.Name = "BTN_Atterberg_limits", .Text = "Atterberg limits"}
+        Me.Separator131 = New Elegant.Ui.Separator() With {.Name = "Separator131"}
+        Me.TOG_Show_AtterbergLimits = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Show_AtterbergLimits", .Text = "Show AtterbergLimits"}
+        Me.BTN_OCR_TESTS = New Elegant.Ui.Button() With {.Name = "BTN_OCR_TESTS", .Text = "OCR TESTS"}
+        Me.TOG_Show_OCR_Tests = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Show_OCR_Tests", .Text = "Show OCR Tests"}
+        Me.TOG_TestsTableView = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TestsTableView", .Text = "TestsTableView"}
+        Me.Panel21 = New System.Windows.Forms.Panel() With {.Name = "Panel21", .Location = New System.Drawing.Point(3, 29)}
+        Me.BTN_SOIL_EST_MAP_DOWN = New Elegant.Ui.Button() With {.Name = "BTN_SOIL_EST_MAP_DOWN", .Text = "SOIL EST MAP DOWN"}
+        Me.BTN_SOIL_EST_MAP_UP = New Elegant.Ui.Button() With {.Name = "BTN_SOIL_EST_MAP_UP", .Text = "SOIL EST MAP UP"}
+        Me.Separator132_P = New Elegant.Ui.Separator() With {.Name = "Separator132_P"}
+        Me.RBTM_RES_D_EC7 = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_EC7", .Text = "RES D EC7"}
+        Me.RBTM_RES_D_EC7_Orr = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_EC7_Orr", .Text = "RES D EC7 Orr"}
+        Me.Separator132bb = New Elegant.Ui.Separator() With {.Name = "Separator132bb"}
+        Me.RBTM_RES_D_EC72 = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_EC72", .Text = "RES D EC72"}
+        Me.RBTM_RES_D_EC7_Orr2 = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_EC7_Orr2", .Text = "RES D EC7 Orr2"}
+        Me.BTN_MODS = New Elegant.Ui.Button() With {.Name = "BTN_MODS", .Text = "MODS"}
+        Me.BTN_Drive_AASHTO = New Elegant.Ui.Button() With {.Name = "BTN_Drive_AASHTO", .Text = "Drive AASHTO"}
+        Me.DRP_FEM_Arrows = New Elegant.Ui.DropDown() With {.Name = "DRP_FEM_Arrows", .Text = "FEM Arrows"}
+        Me.PopupMenu74 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu74"}
+        Me.TOG_FEM_DISP_NO_ARROWS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_DISP_NO_ARROWS", .Text = "FEM DISP NO ARROWS"}
+        Me.TOG_FEM_DISP_COMB = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_DISP_COMB", .Text = "FEM DISP COMB"}
+        Me.TOG_FEM_DISP_DX = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_DISP_DX", .Text = "FEM DISP DX"}
+        Me.TOG_FEM_DISP_DZ = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_DISP_DZ", .Text = "FEM DISP DZ"}
+        Me.Separator132 = New Elegant.Ui.Separator() With {.Name = "Separator132"}
+        Me.TOG_FEM_DISP_ARROWS_SHOWVALS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_DISP_ARROWS_SHOWVALS", .Text = "FEM DISP ARROWS SHOWVALS"}
+        Me.RTB_AutoFHWA = New Elegant.Ui.Button() With {.Name = "RTB_AutoFHWA", .Text = "RTB AutoFHWA"}
+        Me.RTB_BS8081_1989 = New Elegant.Ui.Button() With {.Name = "RTB_BS8081_1989", .Text = "RTB BS8081 1989"}
+        Me.BTN_AASHTO_GSBTW2 = New Elegant.Ui.Button() With {.Name = "BTN_AASHTO_GSBTW2", .Text = "AASHTO GSBTW2"}
+        Me.BTN_AASHTO_GFRP2 = New Elegant.Ui.Button() With {.Name = "BTN_AASHTO_GFRP2", .Text = "AASHTO GFRP2"}
+        Me.Separator133 = New Elegant.Ui.Separator() With {.Name = "Separator133"}
+        Me.Separator134 = New Elegant.Ui.Separator() With {.Name = "Separator134"}
+        Me.BTN_WaveOptions = New Elegant.Ui.Button() With {.Name = "BTN_WaveOptions", .Text = "WaveOptions"}
+        Me.RBTN_Results_WavePressures = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_WavePressures", .Text = "Results WavePressures"}
+        Me.BTN_WAVE_OPTS = New Elegant.Ui.Button() With {.Name = "BTN_WAVE_OPTS", .Text = "WAVE OPTS"}
+        Me.BTN_InsertWallOnLeft = New Elegant.Ui.Button() With {.Name = "BTN_InsertWallOnLeft", .Text = "InsertWallOnLeft"}
+        Me.BTN_SCODES_GEN_BS_6349 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_BS_6349", .Text = "SCODES GEN BS 6349"}
+        Me.TOG_TIDAL = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TIDAL", .Text = "TIDAL"}
+        Me.SPLT_BEARING_CAP = New Elegant.Ui.SplitButton() With {.Name = "SPLT_BEARING_CAP", .Text = "BEARING CAP"}
+        Me.PopupMenu75 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu75"}
+        Me.TOG_BC_Vesic_1973 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_BC_Vesic_1973", .Text = "BC Vesic 1973"}
+        Me.TOG_BC_Meyerhoff_1963 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_BC_Meyerhoff_1963", .Text = "BC Meyerhoff 1963"}
+        Me.TOG_BC_HANSEN_1970 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_BC_HANSEN_1970", .Text = "BC HANSEN 1970"}
+        Me.TOG_BC_EC7 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_BC_EC7", .Text = "BC EC7"}
+        Me.TOG_ADD_RAKER_PILE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ADD_RAKER_PILE", .Text = "ADD RAKER PILE"}
+        Me.Separator135 = New Elegant.Ui.Separator() With {.Name = "Separator135"}
+        Me.TOG_DAMAGE_COST_DO_NOT_PERFORM = New Elegant.Ui.CheckBox() With {.Name = "TOG_DAMAGE_COST_DO_NOT_PERFORM", .Text = "DAMAGE COST DO NOT PERFORM"}
+        Me.TXT_FS_Shaft = New Elegant.Ui.TextBox() With {.Name = "TXT_FS_Shaft"}
+        Me.TXT_FS_Bearing = New Elegant.Ui.TextBox() With {.Name = "TXT_FS_Bearing"}
+        Me.Separator136 = New Elegant.Ui.Separator() With {.Name = "Separator136"}
+        Me.TOG_UTL_CONTOURS_NO = New Elegant.Ui.ComboBox() With {.Name = "TOG_UTL_CONTOURS_NO"}
+        Me.BTN_TUNNEL_SECTIONS = New Elegant.Ui.Button() With {.Name = "BTN_TUNNEL_SECTIONS", .Text = "TUNNEL SECTIONS"}
+        Me.Separator137 = New Elegant.Ui.Separator() With {.Name = "Separator137"}
+        Me.TOG_DRAW_TUNNEL = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_TUNNEL", .Text = "DRAW TUNNEL"}
+        Me.TOG_DRAW_TUNNEL_3D = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_TUNNEL_3D", .Text = "DRAW TUNNEL 3D"}
+        Me.BTN_GEN_CONNECTIONS_3D = New Elegant.Ui.Button() With {.Name = "BTN_GEN_CONNECTIONS_3D", .Text = "GEN CONNECTIONS 3D"}
+        Me.BTN_DriveCTA = New Elegant.Ui.Button() With {.Name = "BTN_DriveCTA", .Text = "DriveCTA"}
+        Me.Separator138 = New Elegant.Ui.Separator() With {.Name = "Separator138"}
+        Me.TOG_EnableMultiThread = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EnableMultiThread", .Text = "EnableMultiThread"}
+        Me.BTN_Cancel = New Elegant.Ui.Button() With {.Name = "BTN_Cancel", .Text = "Cancel"}
+        Me.BTN_GenerateEndPlatesStruts = New Elegant.Ui.Button() With {.Name = "BTN_GenerateEndPlatesStruts", .Text = "GenerateEndPlatesStruts"}
+        Me.btn_save_xml = New Elegant.Ui.Button() With {.Name = "btn_save_xml", .Text = "save xml"}
+        Me.btnTestXMLopen = New Elegant.Ui.Button() With {.Name = "btnTestXMLopen", .Text = "TestXMLopen"}
+        Me.TabSensitivity = New Elegant.Ui.RibbonTabPage() With {.Name = "TabSensitivity", .Text = "TabSensitivity"}
+        Me.RibbonGroup10 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup10", .Text = "RibbonGroup10"}
+        Me.BTN_SensitivityAnalysisOptions = New Elegant.Ui.Button() With {.Name = "BTN_SensitivityAnalysisOptions", .Text = "SensitivityAnalysisOptions"}
+        Me.RIB_sensitivityResults = New Elegant.Ui.RibbonGroup() With {.Name = "RIB_sensitivityResults", .Text = "RIB sensitivityResults"}
+        Me.RibbonGroup12 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup12", .Text = "RibbonGroup12"}
+        Me.BTN_runSensitivity = New Elegant.Ui.Button() With {.Name = "BTN_runSensitivity", .Text = "runSensitivity"}
+        Me.CBX_Sens_Variable = New Elegant.Ui.ComboBox() With {.Name = "CBX_Sens_Variable"}
+        Me.TOG_FEM_PERFORM_C_PHI = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_PERFORM_C_PHI", .Text = "FEM PERFORM C PHI"}
+        Me.DRP_FE_SEC = New Elegant.Ui.DropDown() With {.Name = "DRP_FE_SEC", .Text = "FE SEC"}
+        Me.PopupMenu76 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu76"}
+        Me.TOG_DRAW_FE_SECTION = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_FE_SECTION", .Text = "DRAW FE SECTION"}
+        Me.TOG_FE_SECTIONS_HIDE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FE_SECTIONS_HIDE", .Text = "FE SECTIONS HIDE"}
+        Me.BTN_SOE_FOOTINGS_NL = New Elegant.Ui.Button() With {.Name = "BTN_SOE_FOOTINGS_NL", .Text = "SOE FOOTINGS NL"}
+        Me.TOG_DRAW_SOILZONE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_SOILZONE", .Text = "DRAW SOILZONE"}
+        Me.Separator140 = New Elegant.Ui.Separator() With {.Name = "Separator140"}
+        Me.BTN_SOILZONES_ERASE = New Elegant.Ui.Button() With {.Name = "BTN_SOILZONES_ERASE", .Text = "SOILZONES ERASE"}
+        Me.TabMonitoring = New Elegant.Ui.RibbonTabPage() With {.Name = "TabMonitoring", .Text = "TabMonitoring"}
+        Me.RGB_SiteMaster = New Elegant.Ui.RibbonGroup() With {.Name = "RGB_SiteMaster", .Text = "RGB SiteMaster"}
+        Me.BTN_Open_SiteMaster = New Elegant.Ui.Button() With {.Name = "BTN_Open_SiteMaster", .Text = "Open SiteMaster"}
+        Me.BTN_INCL_Add = New Elegant.Ui.Button() With {.Name = "BTN_INCL_Add", .Text = "INCL Add"}
+        Me.RibbonGroup_INCL_Results = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_INCL_Results", .Text = "INCL Results"}
+        Me.CHK_ShowDisplacements = New Elegant.Ui.CheckBox() With {.Name = "CHK_ShowDisplacements", .Text = "ShowDisplacements"}
+        Me.RibbonGroupTimeline = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupTimeline", .Text = "Timeline"}
+        Me.Slide_Date = New Elegant.Ui.Slider() With {.Name = "Slide_Date"}
+        Me.BTN_AutoPlay = New Elegant.Ui.Button() With {.Name = "BTN_AutoPlay", .Text = "AutoPlay"}
+        Me.CHK_UseTimeLine = New Elegant.Ui.CheckBox() With {.Name = "CHK_UseTimeLine", .Text = "UseTimeLine"}
+        Me.CBX_DisplacementType = New Elegant.Ui.ComboBox() With {.Name = "CBX_DisplacementType"}
+        Me.Panel27 = New Elegant.Ui.Panel() With {.Name = "Panel27"}
+        Me.CBX_TimeInterval = New Elegant.Ui.ComboBox() With {.Name = "CBX_TimeInterval"}
+        Me.Panel28 = New Elegant.Ui.Panel() With {.Name = "Panel28"}
+        Me.TXT_Wait = New Elegant.Ui.TextBox() With {.Name = "TXT_Wait"}
+        Me.Separator141 = New Elegant.Ui.Separator() With {.Name = "Separator141"}
+        Me.DRP_INCL_CONTOURS = New Elegant.Ui.DropDown() With {.Name = "DRP_INCL_CONTOURS", .Text = "INCL CONTOURS"}
+        Me.PopupMenu77 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu77"}
+        Me.TOG_INCL_CONT_NONE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_INCL_CONT_NONE", .Text = "INCL CONT NONE"}
+        Me.TOG_INCL_CONT_POLAR = New Elegant.Ui.ToggleButton() With {.Name = "TOG_INCL_CONT_POLAR", .Text = "INCL CONT POLAR"}
+        Me.TOG_INCL_CONT_X = New Elegant.Ui.ToggleButton() With {.Name = "TOG_INCL_CONT_X", .Text = "INCL CONT X"}
+        Me.TOG_INCL_CONT_Y = New Elegant.Ui.ToggleButton() With {.Name = "TOG_INCL_CONT_Y", .Text = "INCL CONT Y"}
+        Me.SPLT_SENSOR_RESULTS = New Elegant.Ui.SplitButton() With {.Name = "SPLT_SENSOR_RESULTS", .Text = "SENSOR RESULTS"}
+        Me.Separator142b = New Elegant.Ui.Separator() With {.Name = "Separator142b"}
+        Me.Separator142C = New Elegant.Ui.Separator() With {.Name = "Separator142C"}
+        Me.TOG_INCL_DISP_NONE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_INCL_DISP_NONE", .Text = "INCL DISP NONE"}
+        Me.TOG_INCL_DISP_POLAR = New Elegant.Ui.ToggleButton() With {.Name = "TOG_INCL_DISP_POLAR", .Text = "INCL DISP POLAR"}
+        Me.TOG_INCL_DISP_TOP_VIEW = New Elegant.Ui.ToggleButton() With {.Name = "TOG_INCL_DISP_TOP_VIEW", .Text = "INCL DISP TOP VIEW"}
+        Me.SPLT_CONNECT_SENSOR = New Elegant.Ui.SplitButton() With {.Name = "SPLT_CONNECT_SENSOR", .Text = "CONNECT SENSOR"}
+        Me.PopupMenu78 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu78"}
+        Me.Separator1423 = New Elegant.Ui.Separator() With {.Name = "Separator1423"}
+        Me.BTN_SensorConnectToSup = New Elegant.Ui.Button() With {.Name = "BTN_SensorConnectToSup", .Text = "SensorConnectToSup"}
+        Me.Separator142 = New Elegant.Ui.Separator() With {.Name = "Separator142"}
+        Me.PAN_TIMELINE = New Elegant.Ui.Panel() With {.Name = "PAN_TIMELINE"}
+        Me.Panel26 = New Elegant.Ui.Panel() With {.Name = "Panel26"}
+        Me.LAB_EndDate = New Elegant.Ui.Label() With {.Name = "LAB_EndDate", .Text = "EndDate"}
+        Me.LAB_SelectedDate = New Elegant.Ui.Label() With {.Name = "LAB_SelectedDate", .Text = "SelectedDate"}
+        Me.Label11BB = New Elegant.Ui.Label() With {.Name = "Label11BB", .Text = "Label11BB"}
+        Me.LAB_DateStart2 = New Elegant.Ui.Label() With {.Name = "LAB_DateStart2", .Text = "DateStart2"}
+        Me.TOG_UPDATE_SENSOR_CALC = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UPDATE_SENSOR_CALC", .Text = "UPDATE SENSOR CALC"}
+        Me.Separator143B = New Elegant.Ui.Separator() With {.Name = "Separator143B"}
+        Me.Separator143c = New Elegant.Ui.Separator() With {.Name = "Separator143c"}
+        Me.TOG_SENS_STRESSCHECK_MAX = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SENS_STRESSCHECK_MAX", .Text = "SENS STRESSCHECK MAX"}
+        Me.TOG_SENS_STRESSCHECK_GEO = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SENS_STRESSCHECK_GEO", .Text = "SENS STRESSCHECK GEO"}
+        Me.TOG_SENS_STRESSCHECK_STR = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SENS_STRESSCHECK_STR", .Text = "SENS STRESSCHECK STR"}
+        Me.Separator143_DD = New Elegant.Ui.Separator() With {.Name = "Separator143_DD"}
+        Me.BTN_ViewSensorsToBuildings = New Elegant.Ui.Button() With {.Name = "BTN_ViewSensorsToBuildings", .Text = "ViewSensorsToBuildings"}
+        Me.BTN_AddSensorToExtStructreConnect = New Elegant.Ui.Button() With {.Name = "BTN_AddSensorToExtStructreConnect", .Text = "AddSensorToExtStructreConnect"}
+        Me.PopupMenu79 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu79"}
+        Me.TOG_VIEW_BUILDING_ALERT_STATUS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_VIEW_BUILDING_ALERT_STATUS", .Text = "VIEW BUILDING ALERT STATUS"}
+        Me.Separator1433 = New Elegant.Ui.Separator() With {.Name = "Separator1433"}
+        Me.BTN_InclMomentList = New Elegant.Ui.Button() With {.Name = "BTN_InclMomentList", .Text = "InclMomentList"}
+        Me.TOG_InclMomentCalc = New Elegant.Ui.ToggleButton() With {.Name = "TOG_InclMomentCalc", .Text = "InclMomentCalc"}
+        Me.TOG_InclinoMoment_ShowM = New Elegant.Ui.ToggleButton() With {.Name = "TOG_InclinoMoment_ShowM", .Text = "InclinoMoment ShowM"}
+        Me.TOG_InclinoMoment_ShowDX = New Elegant.Ui.ToggleButton() With {.Name = "TOG_InclinoMoment_ShowDX", .Text = "InclinoMoment ShowDX"}
+        Me.BTN_PassInclToStage = New Elegant.Ui.Button() With {.Name = "BTN_PassInclToStage", .Text = "PassInclToStage"}
+        Me.Separator143 = New Elegant.Ui.Separator() With {.Name = "Separator143"}
+        Me.TOG_InclinometerStageSelectDX = New Elegant.Ui.ToggleButton() With {.Name = "TOG_InclinometerStageSelectDX", .Text = "InclinometerStageSelectDX"}
+        Me.TOG_INCL_SHOW_FITTEDDX = New Elegant.Ui.ToggleButton() With {.Name = "TOG_INCL_SHOW_FITTEDDX", .Text = "INCL SHOW FITTEDDX"}
+        Me.TOG_SHOW_INCL_STAGE_MOMENT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SHOW_INCL_STAGE_MOMENT", .Text = "SHOW INCL STAGE MOMENT"}
+        Me.BTN_StageInclinoManualEdit = New Elegant.Ui.Button() With {.Name = "BTN_StageInclinoManualEdit", .Text = "StageInclinoManualEdit"}
+        Me.SPLT_TOPO = New Elegant.Ui.SplitButton() With {.Name = "SPLT_TOPO", .Text = "TOPO"}
+        Me.PopupMenu80 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu80"}
+        Me.BTN_TOPO_ImportUpdatePTS = New Elegant.Ui.Button() With {.Name = "BTN_TOPO_ImportUpdatePTS", .Text = "TOPO ImportUpdatePTS"}
+        Me.BTN_SensorSummaryTable = New Elegant.Ui.Button() With {.Name = "BTN_SensorSummaryTable", .Text = "SensorSummaryTable"}
+        Me.SPLT_TimeLine = New Elegant.Ui.SplitButton() With {.Name = "SPLT_TimeLine", .Text = "TimeLine"}
+        Me.PopupMenu81 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu81"}
+        Me.BTN_EditTimeLineEvents = New Elegant.Ui.Button() With {.Name = "BTN_EditTimeLineEvents", .Text = "EditTimeLineEvents"}
+        Me.BTN_EraseAllTimeLineEvents = New Elegant.Ui.Button() With {.Name = "BTN_EraseAllTimeLineEvents", .Text = "EraseAllTimeLineEvents"}
+        Me.Separator144V = New Elegant.Ui.Separator() With {.Name = "Separator144V"}
+        Me.BTN_CTIME_SHOW_ALL = New Elegant.Ui.Button() With {.Name = "BTN_CTIME_SHOW_ALL", .Text = "CTIME SHOW ALL"}
+        Me.BTN_CTIME_SHOW_STAGE = New Elegant.Ui.Button() With {.Name = "BTN_CTIME_SHOW_STAGE", .Text = "CTIME SHOW STAGE"}
+        Me.Separator144VV = New Elegant.Ui.Separator() With {.Name = "Separator144VV"}
+        Me.TOG_CTIME_ANCHORS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CTIME_ANCHORS", .Text = "CTIME ANCHORS"}
+        Me.TOG_CTIME_STRUTS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CTIME_STRUTS", .Text = "CTIME STRUTS"}
+        Me.TOG_CTIME_WALLS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CTIME_WALLS", .Text = "CTIME WALLS"}
+        Me.Separator144re = New Elegant.Ui.Separator() With {.Name = "Separator144re"}
+        Me.BTN_TopoTemplatesEdit = New Elegant.Ui.Button() With {.Name = "BTN_TopoTemplatesEdit", .Text = "TopoTemplatesEdit"}
+        Me.BTN_SaveSiteMasterProject = New Elegant.Ui.Button() With {.Name = "BTN_SaveSiteMasterProject", .Text = "SaveSiteMasterProject"}
+        Me.Sep144 = New Elegant.Ui.Separator() With {.Name = "Sep144"}
+        Me.BTN_SLOPE_CUSTOM_STAGE = New Elegant.Ui.Button() With {.Name = "BTN_SLOPE_CUSTOM_STAGE", .Text = "SLOPE CUSTOM STAGE"}
+        Me.BTN_SlopeDoNotUseCustom = New Elegant.Ui.Button() With {.Name = "BTN_SlopeDoNotUseCustom", .Text = "SlopeDoNotUseCustom"}
+        Me.BTN_ImportDeep2D = New Elegant.Ui.Button() With {.Name = "BTN_ImportDeep2D", .Text = "ImportDeep2D"}
+        Me.BTN_Drive_Schnabel1982 = New Elegant.Ui.Button() With {.Name = "BTN_Drive_Schnabel1982", .Text = "Drive Schnabel1982"}
+        Me.Separator1440 = New Elegant.Ui.Separator() With {.Name = "Separator1440"}
+        Me.TOG_Tunnel_Settlement = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Tunnel_Settlement", .Text = "Tunnel Settlement"}
+        Me.TOG_Tunnel_Settlement_Consolidation = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Tunnel_Settlement_Consolidation", .Text = "Tunnel Settlement Consolidation"}
+        Me.Separator144 = New Elegant.Ui.Separator() With {.Name = "Separator144"}
+        Me.SPLT_SurfaceElevations = New Elegant.Ui.SplitButton() With {.Name = "SPLT_SurfaceElevations", .Text = "SurfaceElevations"}
+        Me.PopupMenu82 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu82"}
+        Me.Separator145a = New Elegant.Ui.Separator() With {.Name = "Separator145a"}
+        Me.TOG_SURFACEEL_DO_NOTSHOW = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SURFACEEL_DO_NOTSHOW", .Text = "SURFACEEL DO NOTSHOW"}
+        Me.TOG_SURFACEEL_SHADED_CONTOURS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SURFACEEL_SHADED_CONTOURS", .Text = "SURFACEEL SHADED CONTOURS"}
+        Me.TOG_SURFACEEL_CONTOURS_ONLY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SURFACEEL_CONTOURS_ONLY", .Text = "SURFACEEL CONTOURS ONLY"}
+        Me.TOG_SURFACEEL_SHADES_CONTOURS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SURFACEEL_SHADES_CONTOURS", .Text = "SURFACEEL SHADES CONTOURS"}
+        Me.Separator145c = New Elegant.Ui.Separator() With {.Name = "Separator145c"}
+        Me.TOG_SURFACEEL_POINTS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SURFACEEL_POINTS", .Text = "SURFACEEL POINTS"}
+        Me.BTN_GenSoilZoneWiz = New Elegant.Ui.Button() With {.Name = "BTN_GenSoilZoneWiz", .Text = "GenSoilZoneWiz"}
+        Me.Separator145TT = New Elegant.Ui.Separator() With {.Name = "Separator145TT"}
+        Me.BTN_TopoGenGraphs = New Elegant.Ui.Button() With {.Name = "BTN_TopoGenGraphs", .Text = "TopoGenGraphs"}
+        Me.BTN_TopoReportInstances = New Elegant.Ui.Button() With {.Name = "BTN_TopoReportInstances", .Text = "TopoReportInstances"}
+        Me.Separator145AASD = New Elegant.Ui.Separator() With {.Name = "Separator145AASD"}
+        Me.BTN_TOPO_AlertSets = New Elegant.Ui.Button() With {.Name = "BTN_TOPO_AlertSets", .Text = "TOPO AlertSets"}
+        Me.TOG_INCL_CONT_SETTLEMENT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_INCL_CONT_SETTLEMENT", .Text = "INCL CONT SETTLEMENT"}
+        Me.TOG_INCL_CONTOURS_INCLUDETOPO = New Elegant.Ui.ToggleButton() With {.Name = "TOG_INCL_CONTOURS_INCLUDETOPO", .Text = "INCL CONTOURS INCLUDETOPO"}
+        Me.TOG_INCL_CONTOURS_INCLUDE_INCL = New Elegant.Ui.ToggleButton() With {.Name = "TOG_INCL_CONTOURS_INCLUDE_INCL", .Text = "INCL CONTOURS INCLUDE INCL"}
+        Me.Separator145t1 = New Elegant.Ui.Separator() With {.Name = "Separator145t1"}
+        Me.BTN_ConnectTopoToDS = New Elegant.Ui.Button() With {.Name = "BTN_ConnectTopoToDS", .Text = "ConnectTopoToDS"}
+        Me.DRP_TOPO_DS_VIEW = New Elegant.Ui.DropDown() With {.Name = "DRP_TOPO_DS_VIEW", .Text = "TOPO DS VIEW"}
+        Me.PopupMenu83 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu83"}
+        Me.TOG_TOPO_DS_VIEW_CLEAR = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TOPO_DS_VIEW_CLEAR", .Text = "TOPO DS VIEW CLEAR"}
+        Me.TOG_TOPO_DS_VIEW_Dxyz = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TOPO_DS_VIEW_Dxyz", .Text = "TOPO DS VIEW Dxyz"}
+        Me.TOG_TOPO_DS_VIEW_DxDS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TOPO_DS_VIEW_DxDS", .Text = "TOPO DS VIEW DxDS"}
+        Me.TOG_TOPO_DS_VIEW_Dxy = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TOPO_DS_VIEW_Dxy", .Text = "TOPO DS VIEW Dxy"}
+        Me.TOG_TOPO_DS_VIEW_Dz = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TOPO_DS_VIEW_Dz", .Text = "TOPO DS VIEW Dz"}
+        Me.TOG_TOPO_DS_VIEW_Dx = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TOPO_DS_VIEW_Dx", .Text = "TOPO DS VIEW Dx"}
+        Me.TOG_TOPO_DS_VIEW_Dy = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TOPO_DS_VIEW_Dy", .Text = "TOPO DS VIEW Dy"}
+        Me.Separator145 = New Elegant.Ui.Separator() With {.Name = "Separator145"}
+        Me.TOG_TOPO_STORE_DS_GRAPHS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TOPO_STORE_DS_GRAPHS", .Text = "TOPO STORE DS GRAPHS"}
+        Me.Separator146 = New Elegant.Ui.Separator() With {.Name = "Separator146"}
+        Me.BTN_SensorConnect2D_New = New Elegant.Ui.Button() With {.Name = "BTN_SensorConnect2D_New", .Text = "SensorConnect2D New"}
+        Me.Separator147 = New Elegant.Ui.Separator() With {.Name = "Separator147"}
+        Me.TOG_DS_ForceKaFactorAASHTO = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DS_ForceKaFactorAASHTO", .Text = "DS ForceKaFactorAASHTO"}
+        Me.SPLT_BuildingDamageCost = New Elegant.Ui.SplitButton() With {.Name = "SPLT_BuildingDamageCost", .Text = "BuildingDamageCost"}
+        Me.PopupMenu84 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu84"}
+        Me.TOG_Damage_Cost_Do_NotPerform = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Damage_Cost_Do_NotPerform", .Text = "Damage Cost Do NotPerform"}
+        Me.Separator148 = New Elegant.Ui.Separator() With {.Name = "Separator148"}
+        Me.TOG_Damage_Cost_Perform = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Damage_Cost_Perform", .Text = "Damage Cost Perform"}
+        Me.BTN_DamageCost_selectProfile = New Elegant.Ui.Button() With {.Name = "BTN_DamageCost_selectProfile", .Text = "DamageCost selectProfile"}
+        Me.Separator149 = New Elegant.Ui.Separator() With {.Name = "Separator149"}
+        Me.BTN_DamageCostCalculateNow = New Elegant.Ui.Button() With {.Name = "BTN_DamageCostCalculateNow", .Text = "DamageCostCalculateNow"}
+        Me.Separator150 = New Elegant.Ui.Separator() With {.Name = "Separator150"}
+        Me.TOG_BDAMAGE_SHOW_COST_AVERAGE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_BDAMAGE_SHOW_COST_AVERAGE", .Text = "BDAMAGE SHOW COST AVERAGE"}
+        Me.Separator151 = New Elegant.Ui.Separator() With {.Name = "Separator151"}
+        Me.BTN_EXT_Damage_AllStructuresGlobal = New Elegant.Ui.Button() With {.Name = "BTN_EXT_Damage_AllStructuresGlobal", .Text = "EXT Damage AllStructuresGlobal"}
+        Me.BTN_EXT_DamageIgnore = New Elegant.Ui.Button() With {.Name = "BTN_EXT_DamageIgnore", .Text = "EXT DamageIgnore"}
+        Me.DRP_DAMAGE_COST_CONTOURS = New Elegant.Ui.DropDown() With {.Name = "DRP_DAMAGE_COST_CONTOURS", .Text = "DAMAGE COST CONTOURS"}
+        Me.PopupMenu85 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu85"}
+        Me.TOG_DAMAGE_COST_CONTOUR_NONE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DAMAGE_COST_CONTOUR_NONE", .Text = "DAMAGE COST CONTOUR NONE"}
+        Me.TOG_DAMAGE_COST_CONTOUR_AVERAGE_UNIT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DAMAGE_COST_CONTOUR_AVERAGE_UNIT", .Text = "DAMAGE COST CONTOUR AVERAGE UNIT"}
+        Me.TOG_DAMAGE_COST_CONTOUR_COST95 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DAMAGE_COST_CONTOUR_COST95", .Text = "DAMAGE COST CONTOUR COST95"}
+        Me.TOG_DAMAGE_COST_CONTOUR_TOTAL = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DAMAGE_COST_CONTOUR_TOTAL", .Text = "DAMAGE COST CONTOUR TOTAL"}
+        Me.TOG_DAMAGE_COST_CONTOUR_TOTAL_95 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DAMAGE_COST_CONTOUR_TOTAL_95", .Text = "DAMAGE COST CONTOUR TOTAL 95"}
+        Me.Separator152BB = New Elegant.Ui.Separator() With {.Name = "Separator152BB"}
+        Me.BTN_Extruded_STR_AdjustEL = New Elegant.Ui.Button() With {.Name = "BTN_Extruded_STR_AdjustEL", .Text = "Extruded STR AdjustEL"}
+        Me.BTN_TOPO_AdjustWallPer = New Elegant.Ui.Button() With {.Name = "BTN_TOPO_AdjustWallPer", .Text = "TOPO AdjustWallPer"}
+        Me.BTN_TopoGraphsDark = New Elegant.Ui.Button() With {.Name = "BTN_TopoGraphsDark", .Text = "TopoGraphsDark"}
+        Me.TOG_BDG_MultiThread = New Elegant.Ui.ToggleButton() With {.Name = "TOG_BDG_MultiThread", .Text = "BDG MultiThread"}
+        Me.BTN_DGM_COST_CALC = New Elegant.Ui.Button() With {.Name = "BTN_DGM_COST_CALC", .Text = "DGM COST CALC"}
+        Me.SPLT_3D_WIZ = New Elegant.Ui.SplitButton() With {.Name = "SPLT_3D_WIZ", .Text = "3D WIZ"}
+        Me.PopupMenu86 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu86"}
+        Me.TOG_DRAW_2D_DESIGNSECTION = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_2D_DESIGNSECTION", .Text = "DRAW 2D DESIGNSECTION"}
+        Me.TOG_TUNNEL_DS_QUICK_GEN = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TUNNEL_DS_QUICK_GEN", .Text = "TUNNEL DS QUICK GEN"}
+        Me.Separator152_IMPGL = New Elegant.Ui.Separator() With {.Name = "Separator152_IMPGL"}
+        Me.BTN_ImportElevationsGoogle = New Elegant.Ui.Button() With {.Name = "BTN_ImportElevationsGoogle", .Text = "ImportElevationsGoogle"}
+        Me.TOG_DrawSubwayAllignment = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawSubwayAllignment", .Text = "DrawSubwayAllignment"}
+        Me.BTN_ImportElevOpenStreet = New Elegant.Ui.Button() With {.Name = "BTN_ImportElevOpenStreet", .Text = "ImportElevOpenStreet"}
+        Me.BTN_ImportTopo2 = New Elegant.Ui.Button() With {.Name = "BTN_ImportTopo2", .Text = "ImportTopo2"}
+        Me.TOG_ShowDTM_Triangulation = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ShowDTM_Triangulation", .Text = "ShowDTM Triangulation"}
+        Me.TOG_DRAW_CROSS_SECTION = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_CROSS_SECTION", .Text = "DRAW CROSS SECTION"}
+        Me.Separator152CV = New Elegant.Ui.Separator() With {.Name = "Separator152CV"}
+        Me.TOG_DrawBoringOnMap = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawBoringOnMap", .Text = "DrawBoringOnMap"}
+        Me.TOG_POSITION_BORINGONMAP = New Elegant.Ui.ToggleButton() With {.Name = "TOG_POSITION_BORINGONMAP", .Text = "POSITION BORINGONMAP"}
+        Me.TOG_SHOW_3D_DXY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SHOW_3D_DXY", .Text = "SHOW 3D DXY"}
+        Me.TOG_DRAW_3D_EMBANKMENT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_3D_EMBANKMENT", .Text = "DRAW 3D EMBANKMENT"}
+        Me.Separator153 = New Elegant.Ui.Separator() With {.Name = "Separator153"}
+        Me.Separator152 = New Elegant.Ui.Separator() With {.Name = "Separator152"}
+        Me.TOG_GEN_DS_FROM_3D_EMBANKMENT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_GEN_DS_FROM_3D_EMBANKMENT", .Text = "GEN DS FROM 3D EMBANKMENT"}
+        Me.TOG_DAMAGE_COST_CONTOUR_CATEGORY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DAMAGE_COST_CONTOUR_CATEGORY", .Text = "DAMAGE COST CONTOUR CATEGORY"}
+        Me.TOG_ADD_SUBWAY_STATION = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ADD_SUBWAY_STATION", .Text = "ADD SUBWAY STATION"}
+        Me.RibbonTab3D = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTab3D", .Text = "Tab3D"}
+        Me.RibbonGroupMAP = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupMAP", .Text = "MAP"}
+        Me.SPLT_BUILDINGS = New Elegant.Ui.SplitButton() With {.Name = "SPLT_BUILDINGS", .Text = "BUILDINGS"}
+        Me.PopupMenu87 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu87"}
+        Me.Separator154E = New Elegant.Ui.Separator() With {.Name = "Separator154E"}
+        Me.TOG_DRAW_PROJECT_REGION2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_PROJECT_REGION2", .Text = "DRAW PROJECT REGION2"}
+        Me.BTN_ImportBuildingsGoogleMap2 = New Elegant.Ui.Button() With {.Name = "BTN_ImportBuildingsGoogleMap2", .Text = "ImportBuildingsGoogleMap2"}
+        Me.BTN_ImportBuildingsAtCurrentLatLong2 = New Elegant.Ui.Button() With {.Name = "BTN_ImportBuildingsAtCurrentLatLong2", .Text = "ImportBuildingsAtCurrentLatLong2"}
+        Me.BTN_BLDG_IMPORT_FILE2 = New Elegant.Ui.Button() With {.Name = "BTN_BLDG_IMPORT_FILE2", .Text = "BLDG IMPORT FILE2"}
+        Me.BTN_RemoveEXTstruct2 = New Elegant.Ui.Button() With {.Name = "BTN_RemoveEXTstruct2", .Text = "RemoveEXTstruct2"}
+        Me.TOG_MOVE_PLAN2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_MOVE_PLAN2", .Text = "MOVE PLAN2"}
+        Me.RibbonGroupSUR = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupSUR", .Text = "SUR"}
+        Me.Separator154 = New Elegant.Ui.Separator() With {.Name = "Separator154"}
+        Me.Separator155 = New Elegant.Ui.Separator() With {.Name = "Separator155"}
+        Me.RibbonGroup113DSUP = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup113DSUP", .Text = "113DSUP"}
+        Me.Panel22 = New Elegant.Ui.Panel() With {.Name = "Panel22"}
+        Me.BTN_OPTIMIZE_3DFRAME2 = New Elegant.Ui.Button() With {.Name = "BTN_OPTIMIZE_3DFRAME2", .Text = "OPTIMIZE 3DFRAME2"}
+        Me.RibbonGroup11 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup11", .Text = "RibbonGroup11"}
+        Me.RibbonGroup3DGEN = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup3DGEN", .Text = "3DGEN"}
+        Me.SPLT_Images = New Elegant.Ui.SplitButton() With {.Name = "SPLT_Images", .Text = "Images"}
+        Me.PopupMenu88 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu88"}
+        Me.BTN_ImgPlan2 = New Elegant.Ui.Button() With {.Name = "BTN_ImgPlan2", .Text = "ImgPlan2"}
+        Me.Panel23_3D = New Elegant.Ui.Panel() With {.Name = "Panel23_3D"}
+        Me.LAB_SUP_LEV = New Elegant.Ui.Label() With {.Name = "LAB_SUP_LEV", .Text = "SUP LEV"}
+        Me.Panel12 = New Elegant.Ui.Panel() With {.Name = "Panel12"}
+        Me.RibbonGroup32 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup32", .Text = "RibbonGroup32"}
+        Me.SPLT_MAP = New Elegant.Ui.SplitButton() With {.Name = "SPLT_MAP", .Text = "MAP"}
+        Me.PopupMenu89 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu89"}
+        Me.BTN_MAP2 = New Elegant.Ui.ToggleButton() With {.Name = "BTN_MAP2", .Text = "MAP2"}
+        Me.BTN_TunnelSettlementAllDS = New Elegant.Ui.Button() With {.Name = "BTN_TunnelSettlementAllDS", .Text = "TunnelSettlementAllDS"}
+        Me.Separator139a = New Elegant.Ui.Separator() With {.Name = "Separator139a"}
+        Me.TOG_DRAW_UTILITY_QUICK = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_UTILITY_QUICK", .Text = "DRAW UTILITY QUICK"}
+        Me.Separator139d = New Elegant.Ui.Separator() With {.Name = "Separator139d"}
+        Me.TOG_SHOW_DXY_UTILITIES = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SHOW_DXY_UTILITIES", .Text = "SHOW DXY UTILITIES"}
+        Me.SplitButton2 = New Elegant.Ui.SplitButton() With {.Name = "SplitButton2", .Text = "SplitButton2"}
+        Me.PopupMenu90 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu90"}
+        Me.ToggleButton2 = New Elegant.Ui.ToggleButton() With {.Name = "ToggleButton2", .Text = "gleButton2"}
+        Me.TOG_UTL_CONTOURS_DZ = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UTL_CONTOURS_DZ", .Text = "UTL CONTOURS DZ"}
+        Me.BTN_tunnelWizard = New Elegant.Ui.Button() With {.Name = "BTN_tunnelWizard", .Text = "tunnelWizard"}
+        Me.CBX_SupportLevels = New Elegant.Ui.ComboBox() With {.Name = "CBX_SupportLevels"}
+        Me.BTN_TUNNEL_SETTL_3D_OPTS = New Elegant.Ui.Button() With {.Name = "BTN_TUNNEL_SETTL_3D_OPTS", .Text = "TUNNEL SETTL 3D OPTS"}
+        Me.BTN_TunnelCostOpts = New Elegant.Ui.Button() With {.Name = "BTN_TunnelCostOpts", .Text = "TunnelCostOpts"}
+        Me.BTN_DELETE_ALL_CONNECTIONS = New Elegant.Ui.Button() With {.Name = "BTN_DELETE_ALL_CONNECTIONS", .Text = "DELETE ALL CONNECTIONS"}
+        Me.Separator139CC = New Elegant.Ui.Separator() With {.Name = "Separator139CC"}
+        Me.TOG_SHOW_3DCOST = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SHOW_3DCOST", .Text = "SHOW 3DCOST"}
+        Me.SPLT_CALC_3D = New Elegant.Ui.SplitButton() With {.Name = "SPLT_CALC_3D", .Text = "CALC 3D"}
+        Me.PopupMenu91 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu91"}
+        Me.BTN_CALC_3DFRAME = New Elegant.Ui.Button() With {.Name = "BTN_CALC_3DFRAME", .Text = "CALC 3DFRAME"}
+        Me.BTN_Calc3D_CostONLY = New Elegant.Ui.Button() With {.Name = "BTN_Calc3D_CostONLY", .Text = "Calc3D CostONLY"}
+        Me.BTN_ExamineSTRwithinDIST = New Elegant.Ui.Button() With {.Name = "BTN_ExamineSTRwithinDIST", .Text = "ExamineSTRwithinDIST"}
+        Me.SPLT_Wizard2D = New Elegant.Ui.SplitButton() With {.Name = "SPLT_Wizard2D", .Text = "Wizard2D"}
+        Me.PopupMenu92 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu92"}
+        Me.BTN_SOE_Wizard = New Elegant.Ui.Button() With {.Name = "BTN_SOE_Wizard", .Text = "SOE Wizard"}
+        Me.BTN_BasementWiz = New Elegant.Ui.Button() With {.Name = "BTN_BasementWiz", .Text = "BasementWiz"}
+        Me.BTN_StationWizFull = New Elegant.Ui.Button() With {.Name = "BTN_StationWizFull", .Text = "StationWizFull"}
+    End Sub
+
+    Private Sub InitializeComponentPart5()
+        Me.Separator139SLB = New Elegant.Ui.Separator() With {.Name = "Separator139SLB"}
+        Me.BTN_3D_GEN_SLABS_AT_WALLPER = New Elegant.Ui.Button() With {.Name = "BTN_3D_GEN_SLABS_AT_WALLPER", .Text = "3D GEN SLABS AT WALLPER"}
+        Me.BTN_3D_GenAllSlabs = New Elegant.Ui.Button() With {.Name = "BTN_3D_GenAllSlabs", .Text = "3D GenAllSlabs"}
+        Me.BTN_GenBasementWalls = New Elegant.Ui.Button() With {.Name = "BTN_GenBasementWalls", .Text = "GenBasementWalls"}
+        Me.BTN_Gen_BasementWallsALL = New Elegant.Ui.Button() With {.Name = "BTN_Gen_BasementWallsALL", .Text = "Gen BasementWallsALL"}
+        Me.TOG_HIDE_EXTRUDED_STRUCTURES = New Elegant.Ui.ToggleButton() With {.Name = "TOG_HIDE_EXTRUDED_STRUCTURES", .Text = "HIDE EXTRUDED STRUCTURES"}
+        Me.DRP_FEM_q = New Elegant.Ui.DropDown() With {.Name = "DRP_FEM_q", .Text = "FEM q"}
+        Me.PopupMenu93 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu93"}
+        Me.TOG_FEMQ_qx = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMQ_qx", .Text = "FEMQ qx"}
+        Me.TOG_FEMQ_qy = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMQ_qy", .Text = "FEMQ qy"}
+        Me.TOG_FEMQ_absq = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMQ_absq", .Text = "FEMQ absq"}
+        Me.RBTN_Results_CPHI = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_CPHI", .Text = "Results CPHI"}
+        Me.DRP_FEM_sprin = New Elegant.Ui.DropDown() With {.Name = "DRP_FEM_sprin", .Text = "FEM sprin"}
+        Me.PopupMenu94 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu94"}
+        Me.TOG_FEMprin_s1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMprin_s1", .Text = "FEMprin s1"}
+        Me.TOG_FEMprin_s2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMprin_s2", .Text = "FEMprin s2"}
+        Me.TOG_FEMprin_s3 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMprin_s3", .Text = "FEMprin s3"}
+        Me.RBTM_Water_UnconfinedFlow = New Elegant.Ui.Button() With {.Name = "RBTM_Water_UnconfinedFlow", .Text = "Water UnconfinedFlow"}
+        Me.DRP_FE_SHOW = New Elegant.Ui.DropDown() With {.Name = "DRP_FE_SHOW", .Text = "FE SHOW"}
+        Me.PopupMenu95 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu95"}
+        Me.TOG_DRAW_FE_ShowEle = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_FE_ShowEle", .Text = "DRAW FE ShowEle"}
+        Me.TOG_DRAW_FE_ShowNodes = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_FE_ShowNodes", .Text = "DRAW FE ShowNodes"}
+        Me.Separator139BCC = New Elegant.Ui.Separator() With {.Name = "Separator139BCC"}
+        Me.TOG_RT_BC_IncludeMsoilRESX = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RT_BC_IncludeMsoilRESX", .Text = "RT BC IncludeMsoilRESX"}
+        Me.TOG_FEM_normu = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_normu", .Text = "FEM normu"}
+        Me.BTN_SuProfileList = New Elegant.Ui.Button() With {.Name = "BTN_SuProfileList", .Text = "SuProfileList"}
+        Me.BTN_SuProfileAssign = New Elegant.Ui.Button() With {.Name = "BTN_SuProfileAssign", .Text = "SuProfileAssign"}
+        Me.BTN_STRC_IS800_2007 = New Elegant.Ui.Button() With {.Name = "BTN_STRC_IS800_2007", .Text = "STRC IS800 2007"}
+        Me.Separator139 = New Elegant.Ui.Separator() With {.Name = "Separator139"}
+        Me.TOG_UTL_CONTOURS_axialStrain = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UTL_CONTOURS_axialStrain", .Text = "UTL CONTOURS axialStrain"}
+        Me.TOG_UTL_CONTOURS_ShearStrainV = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UTL_CONTOURS_ShearStrainV", .Text = "UTL CONTOURS ShearStrainV"}
+        Me.TOG_UTL_CONTOURS_ShearStrainH = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UTL_CONTOURS_ShearStrainH", .Text = "UTL CONTOURS ShearStrainH"}
+        Me.TOG_UTL_CONTOURS_ShearStrainCOMB = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UTL_CONTOURS_ShearStrainCOMB", .Text = "UTL CONTOURS ShearStrainCOMB"}
+        Me.BTN_DAMAGE_UTIL_ONLY = New Elegant.Ui.Button() With {.Name = "BTN_DAMAGE_UTIL_ONLY", .Text = "DAMAGE UTIL ONLY"}
+        Me.TOG_UTL_CONTOURS_DAMAGESCORE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UTL_CONTOURS_DAMAGESCORE", .Text = "UTL CONTOURS DAMAGESCORE"}
+        Me.SPLT_UTIL_DAMAGE_CLASS = New Elegant.Ui.SplitButton() With {.Name = "SPLT_UTIL_DAMAGE_CLASS", .Text = "UTIL DAMAGE CLASS"}
+        Me.PopupMenu96 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu96"}
+        Me.BTN_UTL_PROF_EDIT = New Elegant.Ui.Button() With {.Name = "BTN_UTL_PROF_EDIT", .Text = "UTL PROF EDIT"}
+        Me.BTN_UTL_PROF_RESET = New Elegant.Ui.Button() With {.Name = "BTN_UTL_PROF_RESET", .Text = "UTL PROF RESET"}
+        Me.BTN_UTL_PROF_ADD_NEW = New Elegant.Ui.Button() With {.Name = "BTN_UTL_PROF_ADD_NEW", .Text = "UTL PROF ADD NEW"}
+        Me.BTN_UTL_DMG_DEL = New Elegant.Ui.Button() With {.Name = "BTN_UTL_DMG_DEL", .Text = "UTL DMG DEL"}
+        Me.SPLT_UTL_DAMAGE_COST = New Elegant.Ui.SplitButton() With {.Name = "SPLT_UTL_DAMAGE_COST", .Text = "UTL DAMAGE COST"}
+        Me.SPLT_TRANSPORTATION = New Elegant.Ui.SplitButton() With {.Name = "SPLT_TRANSPORTATION", .Text = "TRANSPORTATION"}
+        Me.PopupMenu97 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu97"}
+        Me.BTN_TransportCalc = New Elegant.Ui.Button() With {.Name = "BTN_TransportCalc", .Text = "TransportCalc"}
+        Me.BTN_TrimSurfaceBeyondProject = New Elegant.Ui.Button() With {.Name = "BTN_TrimSurfaceBeyondProject", .Text = "TrimSurfaceBeyondProject"}
+        Me.TOG_ADD_3DRAKER = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ADD_3DRAKER", .Text = "ADD 3DRAKER"}
+        Me.Separator156cc = New Elegant.Ui.Separator() With {.Name = "Separator156cc"}
+        Me.BTN_TrasportServiceLevels = New Elegant.Ui.Button() With {.Name = "BTN_TrasportServiceLevels", .Text = "TrasportServiceLevels"}
+        Me.SPLT_PointsOfInterest = New Elegant.Ui.SplitButton() With {.Name = "SPLT_PointsOfInterest", .Text = "PointsOfInterest"}
+        Me.PopupMenu98 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu98"}
+        Me.TOG_PointOfInterestAdd = New Elegant.Ui.ToggleButton() With {.Name = "TOG_PointOfInterestAdd", .Text = "PointOfInterestAdd"}
+        Me.BTN_PointOfInterestGENAUTO = New Elegant.Ui.Button() With {.Name = "BTN_PointOfInterestGENAUTO", .Text = "PointOfInterestGENAUTO"}
+        Me.BTN_PointsOfInterestDelete = New Elegant.Ui.Button() With {.Name = "BTN_PointsOfInterestDelete", .Text = "PointsOfInterestDelete"}
+        Me.BTN_RoutingOptions = New Elegant.Ui.Button() With {.Name = "BTN_RoutingOptions", .Text = "RoutingOptions"}
+        Me.SeparatorTRV = New Elegant.Ui.Separator() With {.Name = "SeparatorTRV"}
+        Me.SPLT_TRANSPORT_RESULTS = New Elegant.Ui.SplitButton() With {.Name = "SPLT_TRANSPORT_RESULTS", .Text = "TRANSPORT RESULTS"}
+        Me.PopupMenu99 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu99"}
+        Me.TOG_TRANSPORT_None = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TRANSPORT_None", .Text = "TRANSPORT None"}
+        Me.TOG_TRANSPORT_SERVICELEVEL = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TRANSPORT_SERVICELEVEL", .Text = "TRANSPORT SERVICELEVEL"}
+        Me.Separator156 = New Elegant.Ui.Separator() With {.Name = "Separator156"}
+        Me.TOG_TRANSPORT_VIEWROUTES = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TRANSPORT_VIEWROUTES", .Text = "TRANSPORT VIEWROUTES"}
+        Me.TOG_ARCH_ALL_DS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ARCH_ALL_DS", .Text = "ARCH ALL DS"}
+        Me.BTN_FEM_DRAWSCALE = New Elegant.Ui.Button() With {.Name = "BTN_FEM_DRAWSCALE", .Text = "FEM DRAWSCALE"}
+        Me.Separator157 = New Elegant.Ui.Separator() With {.Name = "Separator157"}
+        Me.BTN_WALESEG_RECONNECT = New Elegant.Ui.Button() With {.Name = "BTN_WALESEG_RECONNECT", .Text = "WALESEG RECONNECT"}
+        Me.DRP_SETTLVIEW_OPT = New Elegant.Ui.DropDown() With {.Name = "DRP_SETTLVIEW_OPT", .Text = "SETTLVIEW OPT"}
+        Me.PopupMenu100 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu100"}
+        Me.TOG_SETTL_3D_NO_PT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SETTL_3D_NO_PT", .Text = "SETTL 3D NO PT"}
+        Me.TOG_SETTL_3D_SHOW_DV = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SETTL_3D_SHOW_DV", .Text = "SETTL 3D SHOW DV"}
+        Me.TOG_MoveMapRef = New Elegant.Ui.ToggleButton() With {.Name = "TOG_MoveMapRef", .Text = "MoveMapRef"}
+        Me.BTN_TRASPO_BASIC_CALC = New Elegant.Ui.Button() With {.Name = "BTN_TRASPO_BASIC_CALC", .Text = "TRASPO BASIC CALC"}
+        Me.Separator158 = New Elegant.Ui.Separator() With {.Name = "Separator158"}
+        Me.BTN_edit_Time_Histories = New Elegant.Ui.Button() With {.Name = "BTN_edit_Time_Histories", .Text = "edit Time Histories"}
+        Me.RibbonGroupPanel_EQ5 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel_EQ5", .Text = "EQ5"}
+        Me.BTN_FEM_Seismic_Mode = New Elegant.Ui.DropDown() With {.Name = "BTN_FEM_Seismic_Mode", .Text = "FEM Seismic Mode"}
+        Me.PopupMenu101 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu101"}
+        Me.BTN_FEM_SEISMIC_PSEUDOSTATIC = New Elegant.Ui.Button() With {.Name = "BTN_FEM_SEISMIC_PSEUDOSTATIC", .Text = "FEM SEISMIC PSEUDOSTATIC"}
+        Me.BTN_FEM_SEISMIC_TIMEHISTORY = New Elegant.Ui.Button() With {.Name = "BTN_FEM_SEISMIC_TIMEHISTORY", .Text = "FEM SEISMIC TIMEHISTORY"}
+        Me.Ribbon_Dynamic_PostProcess = New Elegant.Ui.RibbonGroup() With {.Name = "Ribbon_Dynamic_PostProcess", .Text = "Dynamic PostProcess"}
+        Me.CBX_dynamicTimestepView = New Elegant.Ui.ComboBox() With {.Name = "CBX_dynamicTimestepView"}
+        Me.BTN_dynamicShowAnalysis = New Elegant.Ui.Button() With {.Name = "BTN_dynamicShowAnalysis", .Text = "dynamicShowAnalysis"}
+        Me.BTN_FEM_THoptions = New Elegant.Ui.Button() With {.Name = "BTN_FEM_THoptions", .Text = "FEM THoptions"}
+        Me.Separator159E = New Elegant.Ui.Separator() With {.Name = "Separator159E"}
+        Me.BTN_ImportUtilitiesShapeFile = New Elegant.Ui.Button() With {.Name = "BTN_ImportUtilitiesShapeFile", .Text = "ImportUtilitiesShapeFile"}
+        Me.BTN_ImportSubwayLinesShapeFiles = New Elegant.Ui.Button() With {.Name = "BTN_ImportSubwayLinesShapeFiles", .Text = "ImportSubwayLinesShapeFiles"}
+        Me.VideoTimerdyn = New System.Windows.Forms.Timer() With {.Name = "VideoTimerdyn"}
+        Me.TOG_IgnoreHoopAction = New Elegant.Ui.ToggleButton() With {.Name = "TOG_IgnoreHoopAction", .Text = "IgnoreHoopAction"}
+        Me.Separator159 = New Elegant.Ui.Separator() With {.Name = "Separator159"}
+        Me.BTN_ImportSoils = New Elegant.Ui.Button() With {.Name = "BTN_ImportSoils", .Text = "ImportSoils"}
+        Me.BTN_ExportSoilsBorings = New Elegant.Ui.Button() With {.Name = "BTN_ExportSoilsBorings", .Text = "ExportSoilsBorings"}
+        Me.BTN_ImportBuildingsFromDxf = New Elegant.Ui.Button() With {.Name = "BTN_ImportBuildingsFromDxf", .Text = "ImportBuildingsFromDxf"}
+        Me.Separator160 = New Elegant.Ui.Separator() With {.Name = "Separator160"}
+        Me.TOG_TreatWallAsLagging = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TreatWallAsLagging", .Text = "TreatWallAsLagging"}
+        Me.TogDrawSoilReinfOnWall = New Elegant.Ui.ToggleButton() With {.Name = "TogDrawSoilReinfOnWall", .Text = "DrawSoilReinfOnWall"}
+        Me.BTN_DriveMSE = New Elegant.Ui.Button() With {.Name = "BTN_DriveMSE", .Text = "DriveMSE"}
+        Me.RibbonGroup33MSE = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup33MSE", .Text = "33MSE"}
+        Me.TXT_MSE_FS_GEO = New Elegant.Ui.TextBox() With {.Name = "TXT_MSE_FS_GEO"}
+        Me.TXT_MSE_PHI_STR = New Elegant.Ui.TextBox() With {.Name = "TXT_MSE_PHI_STR"}
+        Me.Separator161GR = New Elegant.Ui.Separator() With {.Name = "Separator161GR"}
+        Me.GRP_GRAV_ROT_FS = New Elegant.Ui.DropDown() With {.Name = "GRP_GRAV_ROT_FS", .Text = "GRP GRAV ROT FS"}
+        Me.PopupMenu102 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu102"}
+        Me.TOG_GRV_SUP_0 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_GRV_SUP_0", .Text = "GRV SUP 0"}
+        Me.TOG_GRV_SUP_1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_GRV_SUP_1", .Text = "GRV SUP 1"}
+        Me.TOG_GRV_SUP_2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_GRV_SUP_2", .Text = "GRV SUP 2"}
+        Me.DRP_MSE_Sliding = New Elegant.Ui.DropDown() With {.Name = "DRP_MSE_Sliding", .Text = "MSE Sliding"}
+        Me.PopupMenu103 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu103"}
+        Me.TOG_MSE_SLIDE_0 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_MSE_SLIDE_0", .Text = "MSE SLIDE 0"}
+        Me.TOG_MSE_SLIDE_1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_MSE_SLIDE_1", .Text = "MSE SLIDE 1"}
+        Me.Separator161MSE = New Elegant.Ui.Separator() With {.Name = "Separator161MSE"}
+        Me.DRP_MSE_BEARING = New Elegant.Ui.DropDown() With {.Name = "DRP_MSE_BEARING", .Text = "MSE BEARING"}
+        Me.PopupMenu104 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu104"}
+        Me.TOG_MSE_BEARING_0 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_MSE_BEARING_0", .Text = "MSE BEARING 0"}
+        Me.TOG_MSE_BEARING_1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_MSE_BEARING_1", .Text = "MSE BEARING 1"}
+        Me.TOG_GRAVITY_AVERAGE_BEARING_STRESS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_GRAVITY_AVERAGE_BEARING_STRESS", .Text = "GRAVITY AVERAGE BEARING STRESS"}
+        Me.BTN_EXTR_STR_REGEN_WALLS = New Elegant.Ui.Button() With {.Name = "BTN_EXTR_STR_REGEN_WALLS", .Text = "EXTR STR REGEN WALLS"}
+        Me.TOG_Draw_PointsOfInterest = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Draw_PointsOfInterest", .Text = "Draw PointsOfInterest"}
+        Me.RBTM_RES_D_Coulomb_DAS = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_Coulomb_DAS", .Text = "RES D Coulomb DAS"}
+        Me.RBTM_RES_D_Coulomb_DAS2 = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_Coulomb_DAS2", .Text = "RES D Coulomb DAS2"}
+        Me.Separator161CC = New Elegant.Ui.Separator() With {.Name = "Separator161CC"}
+        Me.BTN_ConsequenceLevel = New Elegant.Ui.Button() With {.Name = "BTN_ConsequenceLevel", .Text = "ConsequenceLevel"}
+        Me.DRP_CODES_CAN = New Elegant.Ui.DropDown() With {.Name = "DRP_CODES_CAN", .Text = "CODES CAN"}
+        Me.PopupMenu105 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu105"}
+        Me.BTN_LC_CAN_NR24 = New Elegant.Ui.Button() With {.Name = "BTN_LC_CAN_NR24", .Text = "LC CAN NR24"}
+        Me.BTN_LC_CAN_NR24_28_CRANES = New Elegant.Ui.Button() With {.Name = "BTN_LC_CAN_NR24_28_CRANES", .Text = "LC CAN NR24 28 CRANES"}
+        Me.Separator161 = New Elegant.Ui.Separator() With {.Name = "Separator161"}
+        Me.BTN_LC_CAN_S16_9_LOW = New Elegant.Ui.Button() With {.Name = "BTN_LC_CAN_S16_9_LOW", .Text = "LC CAN S16 9 LOW"}
+        Me.BTN_LC_CAN_S16_9_TYP = New Elegant.Ui.Button() With {.Name = "BTN_LC_CAN_S16_9_TYP", .Text = "LC CAN S16 9 TYP"}
+        Me.BTN_LC_CAN_S16_9_HIGH = New Elegant.Ui.Button() With {.Name = "BTN_LC_CAN_S16_9_HIGH", .Text = "LC CAN S16 9 HIGH"}
+        Me.Separator162 = New Elegant.Ui.Separator() With {.Name = "Separator162"}
+        Me.TXT_ViewHeight = New Elegant.Ui.NumericUpDown() With {.Name = "TXT_ViewHeight"}
+        Me.RibbonGroup33STC = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup33STC", .Text = "33STC"}
+        Me.DRP_DRAW_STONE_COL = New Elegant.Ui.DropDown() With {.Name = "DRP_DRAW_STONE_COL", .Text = "DRAW STONE COL"}
+        Me.PopupMenu106 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu106"}
+        Me.TOG_DRAW_STONE_COLUMN = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_STONE_COLUMN", .Text = "DRAW STONE COLUMN"}
+        Me.TOG_DRAW_STONE_COLUMN_GROUP = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_STONE_COLUMN_GROUP", .Text = "DRAW STONE COLUMN GROUP"}
+        Me.BTN_STONEC_DEL_ALL = New Elegant.Ui.Button() With {.Name = "BTN_STONEC_DEL_ALL", .Text = "STONEC DEL ALL"}
+        Me.BTN_WIZ_EMBANKMENT = New Elegant.Ui.Button() With {.Name = "BTN_WIZ_EMBANKMENT", .Text = "WIZ EMBANKMENT"}
+        Me.BTN_RailwaySpeedProf = New Elegant.Ui.Button() With {.Name = "BTN_RailwaySpeedProf", .Text = "RailwaySpeedProf"}
+        Me.BTN_FEM_CALC_RESUME_FROM_LAST = New Elegant.Ui.Button() With {.Name = "BTN_FEM_CALC_RESUME_FROM_LAST", .Text = "FEM CALC RESUME FROM LAST"}
+        Me.BTN_EQUATIONS_INCLUDE = New Elegant.Ui.Button() With {.Name = "BTN_EQUATIONS_INCLUDE", .Text = "EQUATIONS INCLUDE"}
+        Me.Separator163CD = New Elegant.Ui.Separator() With {.Name = "Separator163CD"}
+        Me.BTN_LaunchCadmapper = New Elegant.Ui.Button() With {.Name = "BTN_LaunchCadmapper", .Text = "LaunchCadmapper"}
+        Me.TOG_GRAV_HIGH_FS_ROT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_GRAV_HIGH_FS_ROT", .Text = "GRAV HIGH FS ROT"}
+        Me.BTN_3D_WIZ_CATERPILLAR_SOE = New Elegant.Ui.Button() With {.Name = "BTN_3D_WIZ_CATERPILLAR_SOE", .Text = "3D WIZ CATERPILLAR SOE"}
+        Me.BTN_3D_FEM_VIEW_MODEL = New Elegant.Ui.Button() With {.Name = "BTN_3D_FEM_VIEW_MODEL", .Text = "3D FEM VIEW MODEL"}
+        Me.TOG_DRAW_WALL_TO_INSERT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_WALL_TO_INSERT", .Text = "DRAW WALL TO INSERT"}
+        Me.BTN_timeDomainResults = New Elegant.Ui.Button() With {.Name = "BTN_timeDomainResults", .Text = "timeDomainResults"}
+        Me.Separator163D = New Elegant.Ui.Separator() With {.Name = "Separator163D"}
+        Me.BTN_SubwayOperationalSettings = New Elegant.Ui.Button() With {.Name = "BTN_SubwayOperationalSettings", .Text = "SubwayOperationalSettings"}
+        Me.BTN_SubwayOperationalAnalyze = New Elegant.Ui.Button() With {.Name = "BTN_SubwayOperationalAnalyze", .Text = "SubwayOperationalAnalyze"}
+        Me.Separator163OPP = New Elegant.Ui.Separator() With {.Name = "Separator163OPP"}
+        Me.BTN_SubwayOperationalResults = New Elegant.Ui.Button() With {.Name = "BTN_SubwayOperationalResults", .Text = "SubwayOperationalResults"}
+        Me.Separator163 = New Elegant.Ui.Separator() With {.Name = "Separator163"}
+        Me.Separator164 = New Elegant.Ui.Separator() With {.Name = "Separator164"}
+        Me.TOG_SOURCE_POINTS_SHOW = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SOURCE_POINTS_SHOW", .Text = "SOURCE POINTS SHOW"}
+        Me.BTN_SubwayOper_ShowNewResults = New Elegant.Ui.Button() With {.Name = "BTN_SubwayOper_ShowNewResults", .Text = "SubwayOper ShowNewResults"}
+        Me.BTN_SourcePointsRegen = New Elegant.Ui.Button() With {.Name = "BTN_SourcePointsRegen", .Text = "SourcePointsRegen"}
+        Me.BTN_DeleteLeftWall = New Elegant.Ui.Button() With {.Name = "BTN_DeleteLeftWall", .Text = "DeleteLeftWall"}
+        Me.SPLT_BIM = New Elegant.Ui.SplitButton() With {.Name = "SPLT_BIM", .Text = "BIM"}
+        Me.PopupMenu107 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu107"}
+        Me.BTN_ExportBIMfile = New Elegant.Ui.Button() With {.Name = "BTN_ExportBIMfile", .Text = "ExportBIMfile"}
+        Me.BTN_TrainTravelAnalysisResults = New Elegant.Ui.Button() With {.Name = "BTN_TrainTravelAnalysisResults", .Text = "TrainTravelAnalysisResults"}
+        Me.Separator165CC = New Elegant.Ui.Separator() With {.Name = "Separator165CC"}
+        Me.BTN_SEGMENTAL_RING_TEMPLATES = New Elegant.Ui.Button() With {.Name = "BTN_SEGMENTAL_RING_TEMPLATES", .Text = "SEGMENTAL RING TEMPLATES"}
+        Me.BTN_SEG_LINING_PANELS = New Elegant.Ui.Button() With {.Name = "BTN_SEG_LINING_PANELS", .Text = "SEG LINING PANELS"}
+        Me.TOG_FEM_RESET_DISPLACEMENTS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_RESET_DISPLACEMENTS", .Text = "FEM RESET DISPLACEMENTS"}
+        Me.TOG_UseSteelForSecantShear = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UseSteelForSecantShear", .Text = "UseSteelForSecantShear"}
+        Me.BTN_TBM_Profiles = New Elegant.Ui.Button() With {.Name = "BTN_TBM_Profiles", .Text = "TBM Profiles"}
+        Me.BTN_TunnelGaskets = New Elegant.Ui.Button() With {.Name = "BTN_TunnelGaskets", .Text = "TunnelGaskets"}
+        Me.RGB_TunnelsFS = New Elegant.Ui.RibbonGroup() With {.Name = "RGB_TunnelsFS", .Text = "RGB TunnelsFS"}
+        Me.TXT_TBM_ConcretePHI = New Elegant.Ui.TextBox() With {.Name = "TXT_TBM_ConcretePHI"}
+        Me.TXT_FS_Panel_hanging = New Elegant.Ui.TextBox() With {.Name = "TXT_FS_Panel_hanging"}
+        Me.TXT_FS_GasketTunnel = New Elegant.Ui.TextBox() With {.Name = "TXT_FS_GasketTunnel"}
+        Me.SPLT_SUBWAY_OPTIMIZER = New Elegant.Ui.SplitButton() With {.Name = "SPLT_SUBWAY_OPTIMIZER", .Text = "SUBWAY OPTIMIZER"}
+        Me.PopupMenu108 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu108"}
+        Me.BTN_SUBWAY_OPT_PERFORM = New Elegant.Ui.Button() With {.Name = "BTN_SUBWAY_OPT_PERFORM", .Text = "SUBWAY OPT PERFORM"}
+        Me.Separator1651 = New Elegant.Ui.Separator() With {.Name = "Separator1651"}
+        Me.BTN_SUBWAYOPT_GEN_STATIONS_FROM_ROADS = New Elegant.Ui.Button() With {.Name = "BTN_SUBWAYOPT_GEN_STATIONS_FROM_ROADS", .Text = "SUBWAYOPT GEN STATIONS FROM ROADS"}
+        Me.TOG_FIT_START_STATION = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FIT_START_STATION", .Text = "FIT START STATION"}
+        Me.TOG_FIT_STATION_AT_POINT2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FIT_STATION_AT_POINT2", .Text = "FIT STATION AT POINT2"}
+        Me.TOG_FIT_END_STATION = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FIT_END_STATION", .Text = "FIT END STATION"}
+        Me.Separator1652 = New Elegant.Ui.Separator() With {.Name = "Separator1652"}
+        Me.TOG_SUBWAY_OPT_DRAW_REGION = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SUBWAY_OPT_DRAW_REGION", .Text = "SUBWAY OPT DRAW REGION"}
+        Me.TOG_SUBWAY_SEARCH_NO_PASS_REGIONS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SUBWAY_SEARCH_NO_PASS_REGIONS", .Text = "SUBWAY SEARCH NO PASS REGIONS"}
+        Me.Separator1653 = New Elegant.Ui.Separator() With {.Name = "Separator1653"}
+        Me.TOG_SUBWAYOPT_SHOW_STATIONS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SUBWAYOPT_SHOW_STATIONS", .Text = "SUBWAYOPT SHOW STATIONS"}
+        Me.TOG_OPTIMIZE_TUNNEL_LINING = New Elegant.Ui.ToggleButton() With {.Name = "TOG_OPTIMIZE_TUNNEL_LINING", .Text = "OPTIMIZE TUNNEL LINING"}
+        Me.DRP_Tunnel2D = New Elegant.Ui.DropDown() With {.Name = "DRP_Tunnel2D", .Text = "Tunnel2D"}
+        Me.PopupMenu109 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu109"}
+        Me.TOG_FEM_HideTunnelResults = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_HideTunnelResults", .Text = "FEM HideTunnelResults"}
+        Me.TOG_SHOW_TUNNEL_JOINT_STRESSES = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SHOW_TUNNEL_JOINT_STRESSES", .Text = "SHOW TUNNEL JOINT STRESSES"}
+        Me.TOG_TUNNEL_JOINT_ROTATIONS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TUNNEL_JOINT_ROTATIONS", .Text = "TUNNEL JOINT ROTATIONS"}
+        Me.BTN_TunnelDataOpts = New Elegant.Ui.Button() With {.Name = "BTN_TunnelDataOpts", .Text = "TunnelDataOpts"}
+        Me.SPLT_TUNNEL_ANALYSIS_OPTS = New Elegant.Ui.SplitButton() With {.Name = "SPLT_TUNNEL_ANALYSIS_OPTS", .Text = "TUNNEL ANALYSIS OPTS"}
+        Me.PopupMenu110 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu110"}
+        Me.TOG_TUNNEL_SPRINGS_DO_NOT_RUN = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TUNNEL_SPRINGS_DO_NOT_RUN", .Text = "TUNNEL SPRINGS DO NOT RUN"}
+        Me.TOG_MOVE_ROADS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_MOVE_ROADS", .Text = "MOVE ROADS"}
+        Me.TOG_HideRoads = New Elegant.Ui.ToggleButton() With {.Name = "TOG_HideRoads", .Text = "HideRoads"}
+        Me.BTN_ImportSubwayDXF = New Elegant.Ui.Button() With {.Name = "BTN_ImportSubwayDXF", .Text = "ImportSubwayDXF"}
+        Me.BTN_SCODES_BS_97_ACCIDENTAL = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_BS_97_ACCIDENTAL", .Text = "SCODES BS 97 ACCIDENTAL"}
+        Me.BTN_SCODES_GEN_BS_EC7 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_BS_EC7", .Text = "SCODES GEN BS EC7"}
+        Me.BTN_SCODES_GEN_BS_EC7_DA1_AND_ACCIDENTAL = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_BS_EC7_DA1_AND_ACCIDENTAL", .Text = "SCODES GEN BS EC7 DA1 AND ACCIDENTAL"}
+        Me.TOG_DRAW_FE_MESHZONE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_FE_MESHZONE", .Text = "DRAW FE MESHZONE"}
+        Me.TOG_TUNNEL_SHOW_VOLUMELOSS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TUNNEL_SHOW_VOLUMELOSS", .Text = "TUNNEL SHOW VOLUMELOSS"}
+        Me.TOG_TUNNEL_SHOW_INFLOWS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TUNNEL_SHOW_INFLOWS", .Text = "TUNNEL SHOW INFLOWS"}
+        Me.BTN_SCODES_GEN_AASHTO9TH_EXTEND = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_AASHTO9TH_EXTEND", .Text = "SCODES GEN AASHTO9TH EXTEND"}
+        Me.BTN_SCODES_PAS8610_2016 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_PAS8610_2016", .Text = "SCODES PAS8610 2016"}
+        Me.BTN_SCODES_AREAMA_2019 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_AREAMA_2019", .Text = "SCODES AREAMA 2019"}
+        Me.Separator165 = New Elegant.Ui.Separator() With {.Name = "Separator165"}
+        Me.BTN_SoilStatisticalProp = New Elegant.Ui.Button() With {.Name = "BTN_SoilStatisticalProp", .Text = "SoilStatisticalProp"}
+        Me.Separator166 = New Elegant.Ui.Separator() With {.Name = "Separator166"}
+        Me.TOG_ANALYSIS_STATISTICAL = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ANALYSIS_STATISTICAL", .Text = "ANALYSIS STATISTICAL"}
+        Me.Separator167CC = New Elegant.Ui.Separator() With {.Name = "Separator167CC"}
+        Me.BTN_STAT_SETTINGS = New Elegant.Ui.Button() With {.Name = "BTN_STAT_SETTINGS", .Text = "STAT SETTINGS"}
+        Me.BTN_SCODES_ASCE7_22_LRFD = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_ASCE7_22_LRFD", .Text = "SCODES ASCE7 22 LRFD"}
+        Me.Separator167 = New Elegant.Ui.Separator() With {.Name = "Separator167"}
+        Me.Separator168FW = New Elegant.Ui.Separator() With {.Name = "Separator168FW"}
+        Me.BTN_FloodAnalysisSettings = New Elegant.Ui.Button() With {.Name = "BTN_FloodAnalysisSettings", .Text = "FloodAnalysisSettings"}
+        Me.TOG_WAVE_ISFLOODING = New Elegant.Ui.ToggleButton() With {.Name = "TOG_WAVE_ISFLOODING", .Text = "WAVE ISFLOODING"}
+        Me.TOG_FLOW_ISFLOODING = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FLOW_ISFLOODING", .Text = "FLOW ISFLOODING"}
+        Me.RGROUP_DRAW_AUTO2 = New Elegant.Ui.RibbonGroup() With {.Name = "RGROUP_DRAW_AUTO2", .Text = "RGROUP DRAW AUTO2"}
+        Me.RibbonTabPageFEM3D = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPageFEM3D", .Text = "FEM3D"}
+        Me.RibbonGroupFEM3D_OPTS = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupFEM3D_OPTS", .Text = "FEM3D OPTS"}
+        Me.RibbonGroup33_FEM_VIEW = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup33_FEM_VIEW", .Text = "33 FEM VIEW"}
+        Me.BTN_VIEW_3D_FEM = New Elegant.Ui.Button() With {.Name = "BTN_VIEW_3D_FEM", .Text = "VIEW 3D FEM"}
+        Me.RibbonGroup3D_FEMRES = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup3D_FEMRES", .Text = "3D FEMRES"}
+        Me.Tool_Erase3 = New Elegant.Ui.ToggleButton() With {.Name = "Tool_Erase3", .Text = "Erase3"}
+        Me.BTN_TrainSections = New Elegant.Ui.Button() With {.Name = "BTN_TrainSections", .Text = "TrainSections"}
+        Me.SPLT_FEM3D_MODEL_OPT = New Elegant.Ui.SplitButton() With {.Name = "SPLT_FEM3D_MODEL_OPT", .Text = "FEM3D MODEL OPT"}
+        Me.PopupMenu111 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu111"}
+        Me.BTN_FEM3D_MODEL_OPT = New Elegant.Ui.Button() With {.Name = "BTN_FEM3D_MODEL_OPT", .Text = "FEM3D MODEL OPT"}
+        Me.SPLT_FEM3D_STAGE_OPTS = New Elegant.Ui.SplitButton() With {.Name = "SPLT_FEM3D_STAGE_OPTS", .Text = "FEM3D STAGE OPTS"}
+        Me.PopupMenu112 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu112"}
+        Me.BTN_FEM3D_StageOpts = New Elegant.Ui.Button() With {.Name = "BTN_FEM3D_StageOpts", .Text = "FEM3D StageOpts"}
+        Me.SPLT_RES_FEM3D_SOIL = New Elegant.Ui.SplitButton() With {.Name = "SPLT_RES_FEM3D_SOIL", .Text = "RES FEM3D SOIL"}
+        Me.SPLT_RES_FEM3D_SUPPORTS = New Elegant.Ui.SplitButton() With {.Name = "SPLT_RES_FEM3D_SUPPORTS", .Text = "RES FEM3D SUPPORTS"}
+        Me.SplitButton3 = New Elegant.Ui.SplitButton() With {.Name = "SplitButton3", .Text = "SplitButton3"}
+        Me.SPLT_RES_FEM3D_WALLS = New Elegant.Ui.SplitButton() With {.Name = "SPLT_RES_FEM3D_WALLS", .Text = "RES FEM3D WALLS"}
+        Me.PopupMenu113 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu113"}
+        Me.TOG_RESFEM_SOIL_NONE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_NONE", .Text = "RESFEM SOIL NONE"}
+        Me.Separator168 = New Elegant.Ui.Separator() With {.Name = "Separator168"}
+        Me.TOG_RESFEM_SOIL_Sxx = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_Sxx", .Text = "RESFEM SOIL Sxx"}
+        Me.TOG_RESFEM_SOIL_SYY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_SYY", .Text = "RESFEM SOIL SYY"}
+        Me.TOG_RESFEM_SOIL_SZZ = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_SZZ", .Text = "RESFEM SOIL SZZ"}
+        Me.Separator169 = New Elegant.Ui.Separator() With {.Name = "Separator169"}
+        Me.TOG_RESFEM_SOIL_txx = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_txx", .Text = "RESFEM SOIL txx"}
+        Me.TOG_RESFEM_SOIL_TYY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_TYY", .Text = "RESFEM SOIL TYY"}
+        Me.TOG_RESFEM_SOIL_TYZ = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_TYZ", .Text = "RESFEM SOIL TYZ"}
+        Me.Separator170 = New Elegant.Ui.Separator() With {.Name = "Separator170"}
+        Me.TOG_RESFEM_SOIL_DX = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_DX", .Text = "RESFEM SOIL DX"}
+        Me.TOG_RESFEM_SOIL_DYY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_DYY", .Text = "RESFEM SOIL DYY"}
+        Me.TOG_RESFEM_SOIL_DZZ = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_DZZ", .Text = "RESFEM SOIL DZZ"}
+        Me.PopupMenu114 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu114"}
+        Me.TOG_RESFEM3_SUP_NONE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_NONE", .Text = "RESFEM3 SUP NONE"}
+        Me.Separator171 = New Elegant.Ui.Separator() With {.Name = "Separator171"}
+        Me.TOG_RESFEM3_SUP_AXIAL = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_AXIAL", .Text = "RESFEM3 SUP AXIAL"}
+        Me.Separator173 = New Elegant.Ui.Separator() With {.Name = "Separator173"}
+        Me.TOG_RESFEM3_SUP_Qy = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_Qy", .Text = "RESFEM3 SUP Qy"}
+        Me.TOG_RESFEM3_SUP_SHEAR_Qz = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_SHEAR_Qz", .Text = "RESFEM3 SUP SHEAR Qz"}
+        Me.Separator172 = New Elegant.Ui.Separator() With {.Name = "Separator172"}
+        Me.TOG_RESFEM3_SUP_TORSION = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_TORSION", .Text = "RESFEM3 SUP TORSION"}
+        Me.Separator174 = New Elegant.Ui.Separator() With {.Name = "Separator174"}
+        Me.TOG_RESFEM3_SUP_Mxx = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_Mxx", .Text = "RESFEM3 SUP Mxx"}
+        Me.TOG_RESFEM3_SUP_Myy = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_Myy", .Text = "RESFEM3 SUP Myy"}
+        Me.Separator175 = New Elegant.Ui.Separator() With {.Name = "Separator175"}
+        Me.TOG_RESFEM3_SUP_Uxx = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_Uxx", .Text = "RESFEM3 SUP Uxx"}
+        Me.TOG_RESFEM3_SUP_DYY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_DYY", .Text = "RESFEM3 SUP DYY"}
+        Me.TOG_RESFEM3_SUP_DZZ = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_DZZ", .Text = "RESFEM3 SUP DZZ"}
+        Me.Separator176 = New Elegant.Ui.Separator() With {.Name = "Separator176"}
+        Me.SPLT_FEM3D_HIDE = New Elegant.Ui.SplitButton() With {.Name = "SPLT_FEM3D_HIDE", .Text = "FEM3D HIDE"}
+        Me.PopupMenu115 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu115"}
+        Me.TOG_FEM3D_HIDE_SOIL = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_HIDE_SOIL", .Text = "FEM3D HIDE SOIL"}
+        Me.TOG_FEM3D_HIDE_WALLS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_HIDE_WALLS", .Text = "FEM3D HIDE WALLS"}
+        Me.TOG_FEM3D_HideBuildings = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_HideBuildings", .Text = "FEM3D HideBuildings"}
+        Me.RibbonGroup33FEM3DSL = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup33FEM3DSL", .Text = "33FEM3DSL"}
+        Me.SPLT_3D_SURFACES = New Elegant.Ui.SplitButton() With {.Name = "SPLT_3D_SURFACES", .Text = "3D SURFACES"}
+        Me.PopupMenu116 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu116"}
+        Me.BTN_EDIT_GROUNDSURFACE = New Elegant.Ui.Button() With {.Name = "BTN_EDIT_GROUNDSURFACE", .Text = "EDIT GROUNDSURFACE"}
+        Me.BTN_SURFACE_EXC_EDIT = New Elegant.Ui.Button() With {.Name = "BTN_SURFACE_EXC_EDIT", .Text = "SURFACE EXC EDIT"}
+        Me.BTN_FEM3D_WATER = New Elegant.Ui.Button() With {.Name = "BTN_FEM3D_WATER", .Text = "FEM3D WATER"}
+        Me.SPLT_3D_SOIL = New Elegant.Ui.SplitButton() With {.Name = "SPLT_3D_SOIL", .Text = "3D SOIL"}
+        Me.PopupMenu117 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu117"}
+        Me.BTN_FEM3D_SOIL_STRATA_EDIT = New Elegant.Ui.Button() With {.Name = "BTN_FEM3D_SOIL_STRATA_EDIT", .Text = "FEM3D SOIL STRATA EDIT"}
+        Me.Separator181 = New Elegant.Ui.Separator() With {.Name = "Separator181"}
+        Me.TOG_RESFEM3_SUP_rx = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_rx", .Text = "RESFEM3 SUP rx"}
+        Me.TOG_RESFEM3_SUP_ry = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_ry", .Text = "RESFEM3 SUP ry"}
+        Me.TOG_RESFEM3_SUP_rz = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_rz", .Text = "RESFEM3 SUP rz"}
+        Me.PopupMenu118 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu118"}
+        Me.TOG_RESFEM3_SHELL_NONE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_NONE", .Text = "RESFEM3 SHELL NONE"}
+        Me.Separator177 = New Elegant.Ui.Separator() With {.Name = "Separator177"}
+        Me.TOG_RESFEM3_SHELL_s11 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_s11", .Text = "RESFEM3 SHELL s11"}
+        Me.TOG_RESFEM3_SHELL_s22 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_s22", .Text = "RESFEM3 SHELL s22"}
+        Me.TOG_RESFEM3_SHELL_s12 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_s12", .Text = "RESFEM3 SHELL s12"}
+        Me.Separator178 = New Elegant.Ui.Separator() With {.Name = "Separator178"}
+        Me.TOG_RESFEM3_SHELL_m11 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_m11", .Text = "RESFEM3 SHELL m11"}
+        Me.TOG_RESFEM3_SHELL_m22 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_m22", .Text = "RESFEM3 SHELL m22"}
+        Me.TOG_RESFEM3_SHELL_m12 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_m12", .Text = "RESFEM3 SHELL m12"}
+        Me.Separator179 = New Elegant.Ui.Separator() With {.Name = "Separator179"}
+        Me.TOG_RESFEM3_SHELL_q1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_q1", .Text = "RESFEM3 SHELL q1"}
+        Me.TOG_RESFEM3_SHELL_q2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_q2", .Text = "RESFEM3 SHELL q2"}
+        Me.Separator180 = New Elegant.Ui.Separator() With {.Name = "Separator180"}
+        Me.TOG_RESFEM3_SHELL_ux = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_ux", .Text = "RESFEM3 SHELL ux"}
+        Me.TOG_RESFEM3_SHELL_uy = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_uy", .Text = "RESFEM3 SHELL uy"}
+        Me.TOG_RESFEM3_SHELL_uz = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_uz", .Text = "RESFEM3 SHELL uz"}
+        Me.Separator182 = New Elegant.Ui.Separator() With {.Name = "Separator182"}
+        Me.TOG_RESFEM3_SHELL_rx = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_rx", .Text = "RESFEM3 SHELL rx"}
+        Me.TOG_RESFEM3_SHELL_ry = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_ry", .Text = "RESFEM3 SHELL ry"}
+        Me.TOG_RESFEM3_SHELL_rz = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_rz", .Text = "RESFEM3 SHELL rz"}
+        Me.TOG_FEM3D_HIDE_walers = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_HIDE_walers", .Text = "FEM3D HIDE walers"}
+        Me.TOG_FEM3D_HIDE_struts = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_HIDE_struts", .Text = "FEM3D HIDE struts"}
+        Me.RibbonGroup33 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup33", .Text = "RibbonGroup33"}
+        Me.BTN_FEM3D_GEN_MESH = New Elegant.Ui.Button() With {.Name = "BTN_FEM3D_GEN_MESH", .Text = "FEM3D GEN MESH"}
+        Me.SPLT_FEM3D_CALC = New Elegant.Ui.SplitButton() With {.Name = "SPLT_FEM3D_CALC", .Text = "FEM3D CALC"}
+        Me.PopupMenu119 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu119"}
+        Me.BTN_FEM3D_CALC = New Elegant.Ui.Button() With {.Name = "BTN_FEM3D_CALC", .Text = "FEM3D CALC"}
+        Me.BTN_FEM3D_CALC_FROM_LAST = New Elegant.Ui.Button() With {.Name = "BTN_FEM3D_CALC_FROM_LAST", .Text = "FEM3D CALC FROM LAST"}
+        Me.TOG_FEM3D_SHOW_DEFORMED = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_SHOW_DEFORMED", .Text = "FEM3D SHOW DEFORMED"}
+        Me.BTN_LAGGING_ARCHING = New Elegant.Ui.Button() With {.Name = "BTN_LAGGING_ARCHING", .Text = "LAGGING ARCHING"}
+        Me.DRP_FEM3D_Undrained = New Elegant.Ui.DropDown() With {.Name = "DRP_FEM3D_Undrained", .Text = "FEM3D Undrained"}
+        Me.PopupMenu120 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu120"}
+        Me.TOG_FEM3U_DesignSection = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3U_DesignSection", .Text = "FEM3U DesignSection"}
+        Me.TOG_FEM3U_Drained = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3U_Drained", .Text = "FEM3U Drained"}
+        Me.TOG_FEM3U_UNDRAINED = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3U_UNDRAINED", .Text = "FEM3U UNDRAINED"}
+        Me.TOG_FEM3U_DEFAULT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3U_DEFAULT", .Text = "FEM3U DEFAULT"}
+        Me.SPLT_FEM3D_WAT = New Elegant.Ui.SplitButton() With {.Name = "SPLT_FEM3D_WAT", .Text = "FEM3D WAT"}
+        Me.PopupMenu121 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu121"}
+        Me.TOG_FEM3D_HYD = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_HYD", .Text = "FEM3D HYD"}
+        Me.TOG_FEM3D_FLOW = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_FLOW", .Text = "FEM3D FLOW"}
+        Me.TOG_FEM3D_HideWaterSurfaces = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_HideWaterSurfaces", .Text = "FEM3D HideWaterSurfaces"}
+        Me.TOG_FEM3D_HIDE_ANCHORS3D = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_HIDE_ANCHORS3D", .Text = "FEM3D HIDE ANCHORS3D"}
+        Me.TOG_FEM3D_HIDE_SLABS3D = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_HIDE_SLABS3D", .Text = "FEM3D HIDE SLABS3D"}
+        Me.BTN_SCODES_AASHTO9TH_SEPARATEWIND = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_AASHTO9TH_SEPARATEWIND", .Text = "SCODES AASHTO9TH SEPARATEWIND"}
+        Me.TOG_TUNNELRES_SMOOTH = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TUNNELRES_SMOOTH", .Text = "TUNNELRES SMOOTH"}
+        Me.BTN_FEM3D_ADD_STAGE = New Elegant.Ui.Button() With {.Name = "BTN_FEM3D_ADD_STAGE", .Text = "FEM3D ADD STAGE"}
+        Me.BTN_FEM3D_DELETESTAGE = New Elegant.Ui.Button() With {.Name = "BTN_FEM3D_DELETESTAGE", .Text = "FEM3D DELETESTAGE"}
+        Me.BTN_FEM3D_InsertStage = New Elegant.Ui.Button() With {.Name = "BTN_FEM3D_InsertStage", .Text = "FEM3D InsertStage"}
+        Me.TOG_LimitCantileverShear = New Elegant.Ui.ToggleButton() With {.Name = "TOG_LimitCantileverShear", .Text = "LimitCantileverShear"}
+        Me.BTN_LimitCantileverShear = New Elegant.Ui.Button() With {.Name = "BTN_LimitCantileverShear", .Text = "LimitCantileverShear"}
+        Me.RibbonGroup34UNDO = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup34UNDO", .Text = "34UNDO"}
+        Me.CHK_UNDO_DISABLE = New Elegant.Ui.CheckBox() With {.Name = "CHK_UNDO_DISABLE", .Text = "UNDO DISABLE"}
+        Me.BTN_FEM3D_SUMMARY = New Elegant.Ui.Button() With {.Name = "BTN_FEM3D_SUMMARY", .Text = "FEM3D SUMMARY"}
+        Me.BTN_FEM_STAGEALL = New Elegant.Ui.Button() With {.Name = "BTN_FEM_STAGEALL", .Text = "FEM STAGEALL"}
+        Me.BTN_3D_WIZ_CATERPILLAR_SOE2 = New Elegant.Ui.Button() With {.Name = "BTN_3D_WIZ_CATERPILLAR_SOE2", .Text = "3D WIZ CATERPILLAR SOE2"}
+        Me.TOG_SELECT_SLAB3D_TIEDOWNS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SELECT_SLAB3D_TIEDOWNS", .Text = "SELECT SLAB3D TIEDOWNS"}
+        Me.BTN_ADD_TIEDOWNS_SLAB3D = New Elegant.Ui.Button() With {.Name = "BTN_ADD_TIEDOWNS_SLAB3D", .Text = "ADD TIEDOWNS SLAB3D"}
+        Me.BTN_ADD_PILES_GROUP_SLAB3D = New Elegant.Ui.Button() With {.Name = "BTN_ADD_PILES_GROUP_SLAB3D", .Text = "ADD PILES GROUP SLAB3D"}
+        Me.TOG_FEMadjustWalers = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMadjustWalers", .Text = "FEMadjustWalers"}
+        Me.BTN_REFRESH_FEM3D = New Elegant.Ui.Button() With {.Name = "BTN_REFRESH_FEM3D", .Text = "REFRESH FEM3D"}
+        Me.DRP_3D_SURCHARGE = New Elegant.Ui.DropDown() With {.Name = "DRP_3D_SURCHARGE", .Text = "3D SURCHARGE"}
+    End Sub
+
+    Private Sub InitializeComponentPart6()
+        Me.PopupMenu122 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu122"}
+        Me.BTN_3D_ADD_WALL_PERIMETER_SURCHARGES = New Elegant.Ui.Button() With {.Name = "BTN_3D_ADD_WALL_PERIMETER_SURCHARGES", .Text = "3D ADD WALL PERIMETER SURCHARGES"}
+        Me.TOG_FEM3D_HIDE_LOADS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_HIDE_LOADS", .Text = "FEM3D HIDE LOADS"}
+        Me.TOG_FEM3D_HIDE_FOUNDATIONS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_HIDE_FOUNDATIONS", .Text = "FEM3D HIDE FOUNDATIONS"}
+        Me.TOG_FEM3D_HIDE_TUNNELS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_HIDE_TUNNELS", .Text = "FEM3D HIDE TUNNELS"}
+        Me.TOG_FEM3D_HIDE_BOLTS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_HIDE_BOLTS", .Text = "FEM3D HIDE BOLTS"}
+        Me.TOG_FEM3D_VIEWMAXSCALES = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_VIEWMAXSCALES", .Text = "FEM3D VIEWMAXSCALES"}
+        Me.TOG_DRAW_STRUT_SPLAY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_STRUT_SPLAY", .Text = "DRAW STRUT SPLAY"}
+        Me.BTN_REMOVE_DUPLICATE_STR = New Elegant.Ui.Button() With {.Name = "BTN_REMOVE_DUPLICATE_STR", .Text = "REMOVE DUPLICATE STR"}
+        Me.BTN_REGEN_WALLPERIMETER_ELEV = New Elegant.Ui.Button() With {.Name = "BTN_REGEN_WALLPERIMETER_ELEV", .Text = "REGEN WALLPERIMETER ELEV"}
+        Me.BTN_Anchors3DIntersect = New Elegant.Ui.Button() With {.Name = "BTN_Anchors3DIntersect", .Text = "Anchors3DIntersect"}
+        Me.Separator183cc = New Elegant.Ui.Separator() With {.Name = "Separator183cc"}
+        Me.BTN_Anchor3DIntersectionRep = New Elegant.Ui.Button() With {.Name = "BTN_Anchor3DIntersectionRep", .Text = "Anchor3DIntersectionRep"}
+        Me.TOG_ANCHOR3D_SHOW_INTERSECTED = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ANCHOR3D_SHOW_INTERSECTED", .Text = "ANCHOR3D SHOW INTERSECTED"}
+        Me.TOG_ShowIntersectionCones = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ShowIntersectionCones", .Text = "ShowIntersectionCones"}
+        Me.DRP_Anchor3D_QUICK = New Elegant.Ui.DropDown() With {.Name = "DRP_Anchor3D_QUICK", .Text = "Anchor3D QUICK"}
+        Me.PopupMenu123 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu123"}
+        Me.Separator183AAA = New Elegant.Ui.Separator() With {.Name = "Separator183AAA"}
+        Me.BTN_ANCH3D_SetAngles = New Elegant.Ui.Button() With {.Name = "BTN_ANCH3D_SetAngles", .Text = "ANCH3D SetAngles"}
+        Me.BTN_ANCH3D_SetAngles_CurrentLevel = New Elegant.Ui.Button() With {.Name = "BTN_ANCH3D_SetAngles_CurrentLevel", .Text = "ANCH3D SetAngles CurrentLevel"}
+        Me.Separator183AABB = New Elegant.Ui.Separator() With {.Name = "Separator183AABB"}
+        Me.BTN_ANCH3D_TO_ROCK_ALL = New Elegant.Ui.Button() With {.Name = "BTN_ANCH3D_TO_ROCK_ALL", .Text = "ANCH3D TO ROCK ALL"}
+        Me.Separator183f = New Elegant.Ui.Separator() With {.Name = "Separator183f"}
+        Me.BTN_DeleteAnchorsAboveWalls = New Elegant.Ui.Button() With {.Name = "BTN_DeleteAnchorsAboveWalls", .Text = "DeleteAnchorsAboveWalls"}
+        Me.BTN_MoveTopAnchorRows = New Elegant.Ui.Button() With {.Name = "BTN_MoveTopAnchorRows", .Text = "MoveTopAnchorRows"}
+        Me.Separator183NC = New Elegant.Ui.Separator() With {.Name = "Separator183NC"}
+        Me.BTN_3D_NODES_MERGE_DELETE = New Elegant.Ui.Button() With {.Name = "BTN_3D_NODES_MERGE_DELETE", .Text = "3D NODES MERGE DELETE"}
+        Me.DRP_HK_CODES = New Elegant.Ui.DropDown() With {.Name = "DRP_HK_CODES", .Text = "HK CODES"}
+        Me.PopupMenu124 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu124"}
+        Me.BTN_HK_2020_GFM = New Elegant.Ui.Button() With {.Name = "BTN_HK_2020_GFM", .Text = "HK 2020 GFM"}
+        Me.BTN_HK_2020_PFM = New Elegant.Ui.Button() With {.Name = "BTN_HK_2020_PFM", .Text = "HK 2020 PFM"}
+        Me.Separator183PB = New Elegant.Ui.Separator() With {.Name = "Separator183PB"}
+        Me.TOG_PILE_ABUT_MODE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_PILE_ABUT_MODE", .Text = "PILE ABUT MODE"}
+        Me.DRP_RES_WATER3D = New Elegant.Ui.DropDown() With {.Name = "DRP_RES_WATER3D", .Text = "RES WATER3D"}
+        Me.PopupMenu125 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu125"}
+        Me.TOG_RESFEM3_U_PressuresSteady = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_U_PressuresSteady", .Text = "RESFEM3 U PressuresSteady"}
+        Me.TOG_RESFEM3_U_NoRES = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_U_NoRES", .Text = "RESFEM3 U NoRES"}
+        Me.TOG_RESFEM3_U_Excess = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_U_Excess", .Text = "RESFEM3 U Excess"}
+        Me.TOG_RESFEM3_U_Waterflow = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_U_Waterflow", .Text = "RESFEM3 U Waterflow"}
+        Me.TOG_RESFEM3_U_FlowX = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_U_FlowX", .Text = "RESFEM3 U FlowX"}
+        Me.TOG_RESFEM3_FlowY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_FlowY", .Text = "RESFEM3 FlowY"}
+        Me.TOG_RESFEM3_U_TotalHead = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_U_TotalHead", .Text = "RESFEM3 U TotalHead"}
+        Me.SPLT_GIF_GENERATOR = New Elegant.Ui.SplitButton() With {.Name = "SPLT_GIF_GENERATOR", .Text = "GIF GENERATOR"}
+        Me.PopupMenu126 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu126"}
+        Me.BTN_GIF_EXPORT = New Elegant.Ui.Button() With {.Name = "BTN_GIF_EXPORT", .Text = "GIF EXPORT"}
+        Me.BTN_GIF_ExportMultDS = New Elegant.Ui.Button() With {.Name = "BTN_GIF_ExportMultDS", .Text = "GIF ExportMultDS"}
+        Me.DRP_FEM3D_GIF = New Elegant.Ui.DropDown() With {.Name = "DRP_FEM3D_GIF", .Text = "FEM3D GIF"}
+        Me.PopupMenu127 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu127"}
+        Me.BTN_FEM3D_ExportGIF = New Elegant.Ui.Button() With {.Name = "BTN_FEM3D_ExportGIF", .Text = "FEM3D ExportGIF"}
+        Me.BTN_FEM3D_GIF_LAST_CLEAR = New Elegant.Ui.Button() With {.Name = "BTN_FEM3D_GIF_LAST_CLEAR", .Text = "FEM3D GIF LAST CLEAR"}
+        Me.DRP_FEM3D_soilcutsection = New Elegant.Ui.DropDown() With {.Name = "DRP_FEM3D_soilcutsection", .Text = "FEM3D soilcutsection"}
+        Me.PopupMenu128 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu128"}
+        Me.Separator183 = New Elegant.Ui.Separator() With {.Name = "Separator183"}
+        Me.BTN_GEN_FEM3D_2D_SECTION = New Elegant.Ui.Button() With {.Name = "BTN_GEN_FEM3D_2D_SECTION", .Text = "GEN FEM3D 2D SECTION"}
+        Me.TOG_FEM3D_Hide2Dsections = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_Hide2Dsections", .Text = "FEM3D Hide2Dsections"}
+        Me.Separator184 = New Elegant.Ui.Separator() With {.Name = "Separator184"}
+        Me.BTN_FEM3D_LineViewItems = New Elegant.Ui.Button() With {.Name = "BTN_FEM3D_LineViewItems", .Text = "FEM3D LineViewItems"}
+        Me.TOG_FEM3D_LinesVisible = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_LinesVisible", .Text = "FEM3D LinesVisible"}
+        Me.Separator186 = New Elegant.Ui.Separator() With {.Name = "Separator186"}
+        Me.TOG_FEM3D_DIS_EXTRUDE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_DIS_EXTRUDE", .Text = "FEM3D DIS EXTRUDE"}
+        Me.CNTM_R3D_Act_FromThisStage = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "CNTM_R3D_Act_FromThisStage", .Text = "R3D Act FromThisStage"}
+        Me.CNTM_R3D_DeactUpToStage = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "CNTM_R3D_DeactUpToStage", .Text = "R3D DeactUpToStage"}
+        Me.TOG_HDD_STR_INSTALL = New Elegant.Ui.ToggleButton() With {.Name = "TOG_HDD_STR_INSTALL", .Text = "HDD STR INSTALL"}
+        Me.TOG_HDD_STR_OPER = New Elegant.Ui.ToggleButton() With {.Name = "TOG_HDD_STR_OPER", .Text = "HDD STR OPER"}
+        Me.TOG_HDD_RES_AxialOper = New Elegant.Ui.ToggleButton() With {.Name = "TOG_HDD_RES_AxialOper", .Text = "HDD RES AxialOper"}
+        Me.Separator188_A = New Elegant.Ui.Separator() With {.Name = "Separator188_A"}
+        Me.TOG_HDD_RES_Pallow = New Elegant.Ui.ToggleButton() With {.Name = "TOG_HDD_RES_Pallow", .Text = "HDD RES Pallow"}
+        Me.Separator188 = New Elegant.Ui.Separator() With {.Name = "Separator188"}
+        Me.DRP_DRAW_3D_ELEMENTS = New Elegant.Ui.DropDown() With {.Name = "DRP_DRAW_3D_ELEMENTS", .Text = "DRAW 3D ELEMENTS"}
+        Me.PopupMenu134 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu134"}
+        Me.TOG_DRAW_3D_PINPILE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_3D_PINPILE", .Text = "DRAW 3D PINPILE"}
+        Me.Separator189BB = New Elegant.Ui.Separator() With {.Name = "Separator189BB"}
+        Me.BTN_DELETE_ALL_BRACKETS = New Elegant.Ui.Button() With {.Name = "BTN_DELETE_ALL_BRACKETS", .Text = "DELETE ALL BRACKETS"}
+        Me.BTN_BRACKETS_GEN_THIS_LEVEL = New Elegant.Ui.Button() With {.Name = "BTN_BRACKETS_GEN_THIS_LEVEL", .Text = "BRACKETS GEN THIS LEVEL"}
+        Me.BTN_BRACKETS_REGEN_ALL = New Elegant.Ui.Button() With {.Name = "BTN_BRACKETS_REGEN_ALL", .Text = "BRACKETS REGEN ALL"}
+        Me.Separator1893 = New Elegant.Ui.Separator() With {.Name = "Separator1893"}
+        Me.BTN_SHOW_3D_SUMMARY = New Elegant.Ui.Button() With {.Name = "BTN_SHOW_3D_SUMMARY", .Text = "SHOW 3D SUMMARY"}
+        Me.Separator189CC = New Elegant.Ui.Separator() With {.Name = "Separator189CC"}
+        Me.BTN_COLUMNS_QUICK_GEN = New Elegant.Ui.Button() With {.Name = "BTN_COLUMNS_QUICK_GEN", .Text = "COLUMNS QUICK GEN"}
+        Me.Separator189 = New Elegant.Ui.Separator() With {.Name = "Separator189"}
+        Me.TOG_GEN_DECK_BEAMS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_GEN_DECK_BEAMS", .Text = "GEN DECK BEAMS"}
+        Me.TimerGettingStarted = New System.Windows.Forms.Timer() With {.Name = "TimerGettingStarted"}
+        Me.DRP_SCODES_CALTRANS = New Elegant.Ui.DropDown() With {.Name = "DRP_SCODES_CALTRANS", .Text = "SCODES CALTRANS"}
+        Me.PopupMenu135 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu135"}
+        Me.BTN_SCODES_GEN_CALTRANS_12b = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_CALTRANS_12b", .Text = "SCODES GEN CALTRANS 12b"}
+        Me.BTN_SCODES_GEN_CALTRANS_12_MOD_B = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_CALTRANS_12_MOD_B", .Text = "SCODES GEN CALTRANS 12 MOD B"}
+        Me.BTN_CALTRANS_2019_8TH = New Elegant.Ui.Button() With {.Name = "BTN_CALTRANS_2019_8TH", .Text = "CALTRANS 2019 8TH"}
+        Me.BTN_CALTRANS_2019_8TH_ABUTMENTS = New Elegant.Ui.Button() With {.Name = "BTN_CALTRANS_2019_8TH_ABUTMENTS", .Text = "CALTRANS 2019 8TH ABUTMENTS"}
+        Me.Separator190 = New Elegant.Ui.Separator() With {.Name = "Separator190"}
+        Me.TOG_UseAxialFSgeotechForOpt = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UseAxialFSgeotechForOpt", .Text = "UseAxialFSgeotechForOpt"}
+        Me.TOG_FS_HYD_WalLEmbed = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FS_HYD_WalLEmbed", .Text = "FS HYD WalLEmbed"}
+        Me.BTN_FS_ROT_ADVANCED = New Elegant.Ui.Button() With {.Name = "BTN_FS_ROT_ADVANCED", .Text = "FS ROT ADVANCED"}
+        Me.BTN_INCL_PASS_FITTED_FROM_OTHER_DS = New Elegant.Ui.Button() With {.Name = "BTN_INCL_PASS_FITTED_FROM_OTHER_DS", .Text = "INCL PASS FITTED FROM OTHER DS"}
+        Me.TimerMutliThread = New System.Windows.Forms.Timer() With {.Name = "TimerMutliThread"}
+        Me.PopupMenu136 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu136"}
+        Me.DRP_CAP_PLAN_REACT = New Elegant.Ui.DropDown() With {.Name = "DRP_CAP_PLAN_REACT", .Text = "CAP PLAN REACT"}
+        Me.PopupMenu137 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu137"}
+        Me.TOG_CAP_PILE_R_NotVisib = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CAP_PILE_R_NotVisib", .Text = "CAP PILE R NotVisib"}
+        Me.TOG_CAP_PILE_R_Total = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CAP_PILE_R_Total", .Text = "CAP PILE R Total"}
+        Me.TOG_CAP_PILE_R_XY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CAP_PILE_R_XY", .Text = "CAP PILE R XY"}
+        Me.TOG_CAP_PILE_R_X = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CAP_PILE_R_X", .Text = "CAP PILE R X"}
+        Me.TOG_CAP_PILE_R_Y = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CAP_PILE_R_Y", .Text = "CAP PILE R Y"}
+        Me.TOG_CAP_PILE_R_LocalXY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CAP_PILE_R_LocalXY", .Text = "CAP PILE R LocalXY"}
+        Me.TOG_ShowPileXDirection = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ShowPileXDirection", .Text = "ShowPileXDirection"}
+        Me.TOG_CAP_PILE_R_Z = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CAP_PILE_R_Z", .Text = "CAP PILE R Z"}
+        Me.BTN_EditStrutPressLevels3D = New Elegant.Ui.Button() With {.Name = "BTN_EditStrutPressLevels3D", .Text = "EditStrutPressLevels3D"}
+        Me.BTN_WIZ_BREAKWATER = New Elegant.Ui.Button() With {.Name = "BTN_WIZ_BREAKWATER", .Text = "WIZ BREAKWATER"}
+        Me.BTN_ImportBoringsAI = New Elegant.Ui.Button() With {.Name = "BTN_ImportBoringsAI", .Text = "ImportBoringsAI"}
+        Me.ButtonGroupBEFStability = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroupBEFStability"}
+        Me.SeparatorAnalysis = New Elegant.Ui.Separator() With {.Name = "SeparatorAnalysis"}
+        Me.ButtonGroupMeshDeltaValue = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroupMeshDeltaValue"}
+        Me.DropDown1 = New Elegant.Ui.DropDown() With {.Name = "DropDown1", .Text = "DropDown1"}
+        Me.ApplicationMenuRightPanePopupMenu1 = New Elegant.Ui.ApplicationMenuRightPanePopupMenu() With {.Name = "ApplicationMenuRightPanePopupMenu1"}
+        Me.ButtonSaveAs_ = New Elegant.Ui.Button() With {.Name = "ButtonSaveAs_", .Text = "ButtonSaveAs"}
+        Me.SaveAsVersion2007_ = New Elegant.Ui.Button() With {.Name = "SaveAsVersion2007_", .Text = "SaveAsVersion2007"}
+        Me.SaveAsVersion2006_ = New Elegant.Ui.Button() With {.Name = "SaveAsVersion2006_", .Text = "SaveAsVersion2006"}
+        Me.ScreenTip1 = New Elegant.Ui.ScreenTip() With {.Name = "ScreenTip1"}
+        Me.RibbonGroup2 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup2", .Text = "RibbonGroup2"}
+        Me.BTN_ShowTransparent = New Elegant.Ui.ToggleButton() With {.Name = "BTN_ShowTransparent", .Text = "ShowTransparent"}
+        Me.RBTN_SCODES_EDIT = New Elegant.Ui.SplitButton() With {.Name = "RBTN_SCODES_EDIT", .Text = "SCODES EDIT"}
+        Me.Panel3 = New Elegant.Ui.Panel() With {.Name = "Panel3"}
+        Me.Panel5 = New Elegant.Ui.Panel() With {.Name = "Panel5"}
+        Me.RBTN_Results_GlobalEnv = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_GlobalEnv", .Text = "Results GlobalEnv"}
+        Me.RBTN_Results_STR = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_STR", .Text = "Results STR"}
+        Me.RBTN_Results_WaterNet = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_WaterNet", .Text = "Results WaterNet"}
+        Me.RBTN_Results_Wlineload = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Wlineload", .Text = "Results Wlineload"}
+        Me.SectionImages = New System.Windows.Forms.ImageList() With {.Name = "SectionImages"}
+        Me.RibbonGroupDiagrams = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupDiagrams", .Text = "Diagrams"}
+        Me.MNU_DIS_M_Gradient = New Elegant.Ui.Button() With {.Name = "MNU_DIS_M_Gradient", .Text = "DIS M Gradient"}
+        Me.Panel9 = New System.Windows.Forms.Panel() With {.Name = "Panel9", .Location = New System.Drawing.Point(3, 3)}
+        Me.Separator13 = New Elegant.Ui.Separator() With {.Name = "Separator13"}
+        Me.Separator14 = New Elegant.Ui.Separator() With {.Name = "Separator14"}
+        Me.RBTM_CONC_ITA2000_ULT = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_ITA2000_ULT", .Text = "CONC ITA2000 ULT"}
+        Me.RBTM_CONC_ITA2000_ALL = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_ITA2000_ALL", .Text = "CONC ITA2000 ALL"}
+        Me.RibbonGroup3 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup3", .Text = "RibbonGroup3"}
+        Me.TOG_RAT_COMB = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RAT_COMB", .Text = "RAT COMB"}
+        Me.TOG_RAT_Moment = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RAT_Moment", .Text = "RAT Moment"}
+        Me.TOG_RAT_Shear = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RAT_Shear", .Text = "RAT Shear"}
+        Me.ContextMenuExtenderProvider1 = New Elegant.Ui.ContextMenuExtenderProvider() With {.Name = "ContextMenuExtenderProvider1"}
+        Me.PopupMenu30 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu30"}
+        Me.BTN_REP_Options = New Elegant.Ui.Button() With {.Name = "BTN_REP_Options", .Text = "REP Options"}
+        Me.BTN_REP_PrintSummary = New Elegant.Ui.Button() With {.Name = "BTN_REP_PrintSummary", .Text = "REP PrintSummary"}
+        Me.SPLT_Settlements = New Elegant.Ui.SplitButton() With {.Name = "SPLT_Settlements", .Text = "Settlements"}
+        Me.PopupMenu55 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu55"}
+        Me.BTN_PerformBatchTestingWithSave = New Elegant.Ui.Button() With {.Name = "BTN_PerformBatchTestingWithSave", .Text = "PerformBatchTestingWithSave"}
+        Me.BTN_BatchForm = New Elegant.Ui.Button() With {.Name = "BTN_BatchForm", .Text = "BatchForm"}
+        Me.TOG_Zoom1to1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Zoom1to1", .Text = "Zoom1to1"}
+        Me.TOG_SLP_ANAL_BISHOP = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLP_ANAL_BISHOP", .Text = "SLP ANAL BISHOP"}
+        Me.Separator67 = New Elegant.Ui.Separator() With {.Name = "Separator67"}
+        Me.Separator68 = New Elegant.Ui.Separator() With {.Name = "Separator68"}
+        Me.BTN_STRC_EUR_ALLOW = New Elegant.Ui.Button() With {.Name = "BTN_STRC_EUR_ALLOW", .Text = "STRC EUR ALLOW"}
+        Me.BTN_SCODES_GEN_EUR_DA1 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_EUR_DA1", .Text = "SCODES GEN EUR DA1"}
+        Me.Separator69 = New Elegant.Ui.Separator() With {.Name = "Separator69"}
+        Me.Separator70 = New Elegant.Ui.Separator() With {.Name = "Separator70"}
+        Me.RibbonGroup_PileSettings = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_PileSettings", .Text = "PileSettings"}
+        Me.BTN_PileSettings = New Elegant.Ui.Button() With {.Name = "BTN_PileSettings", .Text = "PileSettings"}
+        Me.Separator72 = New Elegant.Ui.Separator() With {.Name = "Separator72"}
+        Me.LAB_SoilNailTestQskin = New Elegant.Ui.Label() With {.Name = "LAB_SoilNailTestQskin", .Text = "SoilNailTestQskin"}
+        Me.ButtonGroupSlopeNailsQ = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroupSlopeNailsQ"}
+        Me.Panel10 = New Elegant.Ui.Panel() With {.Name = "Panel10"}
+        Me.Group_UserGraphs = New Elegant.Ui.RibbonGroup() With {.Name = "Group_UserGraphs", .Text = "Group UserGraphs"}
+        Me.BTN_UserGraphs = New Elegant.Ui.Button() With {.Name = "BTN_UserGraphs", .Text = "UserGraphs"}
+        Me.RBTM_STR_Standard_3 = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_3", .Text = "STR Standard 3"}
+        Me.Separator73 = New Elegant.Ui.Separator() With {.Name = "Separator73"}
+        Me.TOG_SLP_RadiiWallBottom = New Elegant.Ui.Button() With {.Name = "TOG_SLP_RadiiWallBottom", .Text = "SLP RadiiWallBottom"}
+        Me.RibbonGroup27 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup27", .Text = "RibbonGroup27"}
+        Me.DRP_Supports = New Elegant.Ui.DropDown() With {.Name = "DRP_Supports", .Text = "Supports"}
+        Me.PopupMenu56 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu56"}
+        Me.Separator43 = New Elegant.Ui.Separator() With {.Name = "Separator43"}
+        Me.RibbonGroup31 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup31", .Text = "RibbonGroup31"}
+        Me.DRP_Loads = New Elegant.Ui.DropDown() With {.Name = "DRP_Loads", .Text = "Loads"}
+        Me.PopupMenu57 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu57"}
+        Me.TOG_PILERES_LOCAL_REACT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_PILERES_LOCAL_REACT", .Text = "PILERES LOCAL REACT"}
+        Me.Separator191 = New Elegant.Ui.Separator() With {.Name = "Separator191"}
+        Me.Separator192 = New Elegant.Ui.Separator() With {.Name = "Separator192"}
+        Me.DRP_SCODES_USACE = New Elegant.Ui.DropDown() With {.Name = "DRP_SCODES_USACE", .Text = "SCODES USACE"}
+        Me.PopupMenu138 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu138"}
+        Me.BTN_SCODE_USACE_EM1110_2_2104_TableE1 = New Elegant.Ui.Button() With {.Name = "BTN_SCODE_USACE_EM1110_2_2104_TableE1", .Text = "SCODE USACE EM1110 2 2104 TableE1"}
+        Me.BTN_SCODE_USACE_EM1110_2_2104_TableE2 = New Elegant.Ui.Button() With {.Name = "BTN_SCODE_USACE_EM1110_2_2104_TableE2", .Text = "SCODE USACE EM1110 2 2104 TableE2"}
+        Me.BTN_SCODE_USACE_EM1110_2_2104_TableE3 = New Elegant.Ui.Button() With {.Name = "BTN_SCODE_USACE_EM1110_2_2104_TableE3", .Text = "SCODE USACE EM1110 2 2104 TableE3"}
+        Me.SPLT_AI_CHAT = New Elegant.Ui.SplitButton() With {.Name = "SPLT_AI_CHAT", .Text = "AI CHAT"}
+        Me.PopupMenu139 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu139"}
+        Me.TOG_AI_CHAT_DO_NOT_START = New Elegant.Ui.ToggleButton() With {.Name = "TOG_AI_CHAT_DO_NOT_START", .Text = "AI CHAT DO NOT START"}
+        Me.BTN_START_WIZ = New Elegant.Ui.Button() With {.Name = "BTN_START_WIZ", .Text = "START WIZ"}
+        Me.BTN_AI_GenerateProblemCases = New Elegant.Ui.Button() With {.Name = "BTN_AI_GenerateProblemCases", .Text = "AI GenerateProblemCases"}
+        Me.Separator193 = New Elegant.Ui.Separator() With {.Name = "Separator193"}
+        Me.SPLT_CN_LoadCombs = New Elegant.Ui.SplitButton() With {.Name = "SPLT_CN_LoadCombs", .Text = "CN LoadCombs"}
+        Me.PopupMenu140 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu140"}
+        Me.BTN_SCODES_GEN_CN3_2 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_CN3_2", .Text = "SCODES GEN CN3 2"}
+        Me.BTN_SCODES_GEN_CN2_2 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_CN2_2", .Text = "SCODES GEN CN2 2"}
+        Me.BTN_SCODES_GEN_CN1_2 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_CN1_2", .Text = "SCODES GEN CN1 2"}
+        Me.BTN_SCODES_SWEDEN_EC7_1997 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_SWEDEN_EC7_1997", .Text = "SCODES SWEDEN EC7 1997"}
+        Me.SPLT_CALIBRATION_AI = New Elegant.Ui.SplitButton() With {.Name = "SPLT_CALIBRATION_AI", .Text = "CALIBRATION AI"}
+        Me.PopupMenu141 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu141"}
+        Me.BTN_CalibrationAnalysis = New Elegant.Ui.Button() With {.Name = "BTN_CalibrationAnalysis", .Text = "CalibrationAnalysis"}
+        Me.btn_getstartedWiz2 = New Elegant.Ui.Button() With {.Name = "btn_getstartedWiz2", .Text = "getstartedWiz2"}
+        Me.BTN_ExampleVideos = New Elegant.Ui.Button() With {.Name = "BTN_ExampleVideos", .Text = "ExampleVideos"}
+        Me.BTN_TrainingVideos = New Elegant.Ui.Button() With {.Name = "BTN_TrainingVideos", .Text = "TrainingVideos"}
+        Me.RibbonGroup34W = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup34W", .Text = "34W"}
+        Me.BTN_Workshops = New Elegant.Ui.Button() With {.Name = "BTN_Workshops", .Text = "Workshops"}
+        Me.Separator194_UNSAT = New Elegant.Ui.Separator() With {.Name = "Separator194_UNSAT"}
+        Me.BTN_UnsatOptions = New Elegant.Ui.Button() With {.Name = "BTN_UnsatOptions", .Text = "UnsatOptions"}
+        Me.Separator194T = New Elegant.Ui.Separator() With {.Name = "Separator194T"}
+        Me.BTN_TransientParameters = New Elegant.Ui.Button() With {.Name = "BTN_TransientParameters", .Text = "TransientParameters"}
+        Me.BTN_FEM_3D_Prestress = New Elegant.Ui.Button() With {.Name = "BTN_FEM_3D_Prestress", .Text = "FEM 3D Prestress"}
+        Me.BTN_REP_Print_Current = New Elegant.Ui.Button() With {.Name = "BTN_REP_Print_Current", .Text = "REP Print Current"}
+        Me.BTN_REP_Print_AllDS = New Elegant.Ui.Button() With {.Name = "BTN_REP_Print_AllDS", .Text = "REP Print AllDS"}
+        Me.BTN_REP_Print_DSreportALL = New Elegant.Ui.Button() With {.Name = "BTN_REP_Print_DSreportALL", .Text = "REP Print DSreportALL"}
+        Me.BTN_REP_Print_DSreport = New Elegant.Ui.Button() With {.Name = "BTN_REP_Print_DSreport", .Text = "REP Print DSreport"}
+        Me.BTN_REP_Print_QuickSummary = New Elegant.Ui.Button() With {.Name = "BTN_REP_Print_QuickSummary", .Text = "REP Print QuickSummary"}
+        Me.BTN_REP_FullOptions = New Elegant.Ui.Button() With {.Name = "BTN_REP_FullOptions", .Text = "REP FullOptions"}
+        Me.Separator15 = New Elegant.Ui.Separator() With {.Name = "Separator15"}
+        Me.MNU_Sections_AddAsNew = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "MNU_Sections_AddAsNew", .Text = "Sections AddAsNew"}
+        Me.RBTM_EQ_WoodManual = New Elegant.Ui.ToggleButton() With {.Name = "RBTM_EQ_WoodManual", .Text = "EQ WoodManual"}
+        Me.Separator16 = New Elegant.Ui.Separator() With {.Name = "Separator16"}
+        Me.RBTM_EQ_Mononobe = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_Mononobe", .Text = "EQ Mononobe"}
+        Me.Separator17 = New Elegant.Ui.Separator() With {.Name = "Separator17"}
+        Me.Separator18 = New Elegant.Ui.Separator() With {.Name = "Separator18"}
+        Me.Separator19 = New Elegant.Ui.Separator() With {.Name = "Separator19"}
+        Me.RBTM_EQ_Rigid = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_Rigid", .Text = "EQ Rigid"}
+        Me.RibbonGroup4 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup4", .Text = "RibbonGroup4"}
+        Me.SPLT_LoadComb = New Elegant.Ui.SplitButton() With {.Name = "SPLT_LoadComb", .Text = "LoadComb"}
+        Me.PANEL_LoadComb = New Elegant.Ui.Panel() With {.Name = "PANEL_LoadComb"}
+        Me.CHK_UseLC = New Elegant.Ui.CheckBox() With {.Name = "CHK_UseLC", .Text = "UseLC"}
+        Me.CBX_LoadCombs = New Elegant.Ui.ComboBox() With {.Name = "CBX_LoadCombs"}
+        Me.Label3 = New Elegant.Ui.Label() With {.Name = "Label3", .Text = "Label3"}
+        Me.PopupMenu31 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu31"}
+        Me.BTN_ShowLoadCombinations = New Elegant.Ui.Button() With {.Name = "BTN_ShowLoadCombinations", .Text = "ShowLoadCombinations"}
+        Me.Separator23 = New Elegant.Ui.Separator() With {.Name = "Separator23"}
+        Me.BTN_GenerateLCpermutations = New Elegant.Ui.Button() With {.Name = "BTN_GenerateLCpermutations", .Text = "GenerateLCpermutations"}
+        Me.Separator24 = New Elegant.Ui.Separator() With {.Name = "Separator24"}
+        Me.BTN_GenerateAllDS = New Elegant.Ui.Button() With {.Name = "BTN_GenerateAllDS", .Text = "GenerateAllDS"}
+        Me.PopupMenu32 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu32"}
+        Me.BTN_STRC_US_ALLOW = New Elegant.Ui.Button() With {.Name = "BTN_STRC_US_ALLOW", .Text = "STRC US ALLOW"}
+        Me.BTN_STRC_US_LRFD = New Elegant.Ui.Button() With {.Name = "BTN_STRC_US_LRFD", .Text = "STRC US LRFD"}
+        Me.BTN_STRC_EUR = New Elegant.Ui.Button() With {.Name = "BTN_STRC_EUR", .Text = "STRC EUR"}
+        Me.Separator25 = New Elegant.Ui.Separator() With {.Name = "Separator25"}
+        Me.Separator26 = New Elegant.Ui.Separator() With {.Name = "Separator26"}
+        Me.BTN_CodeAdvanced = New Elegant.Ui.Button() With {.Name = "BTN_CodeAdvanced", .Text = "CodeAdvanced"}
+        Me.RibbonTabPage14 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage14", .Text = "RibbonTabPage14"}
+        Me.RibbonGroup5 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup5", .Text = "RibbonGroup5"}
+        Me.CHK_Use_Custom_FS_TBGEO = New Elegant.Ui.CheckBox() With {.Name = "CHK_Use_Custom_FS_TBGEO", .Text = "Use Custom FS TBGEO"}
+        Me.TXT_Tieback_FS_Geo = New Elegant.Ui.TextBox() With {.Name = "TXT_Tieback_FS_Geo"}
+        Me.TOG_ShowMcap = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ShowMcap", .Text = "ShowMcap"}
+        Me.TOG_ShowVcap = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ShowVcap", .Text = "ShowVcap"}
+        Me.Separator27 = New Elegant.Ui.Separator() With {.Name = "Separator27"}
+        Me.TOG_ConsiderServiceConc = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ConsiderServiceConc", .Text = "ConsiderServiceConc"}
+        Me.RBTN_Results_Axial = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Axial", .Text = "Results Axial"}
+        Me.RBTN_Results_iHYD = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_iHYD", .Text = "Results iHYD"}
+        Me.BTN_STRC_ITA = New Elegant.Ui.Button() With {.Name = "BTN_STRC_ITA", .Text = "STRC ITA"}
+        Me.Separator28 = New Elegant.Ui.Separator() With {.Name = "Separator28"}
+        Me.TOG_CodesShowIndividual = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CodesShowIndividual", .Text = "CodesShowIndividual"}
+        Me.TOG_RESFEM_SOIL_DTOTAL = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_DTOTAL", .Text = "RESFEM SOIL DTOTAL"}
+        Me.Separator185 = New Elegant.Ui.Separator() With {.Name = "Separator185"}
+        Me.TOG_RESFEM3D_SOIL_FAILRAT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3D_SOIL_FAILRAT", .Text = "RESFEM3D SOIL FAILRAT"}
+        Me.TOG_RESFEM3D_SOIL_LOADANGLE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3D_SOIL_LOADANGLE", .Text = "RESFEM3D SOIL LOADANGLE"}
+        Me.TOG_RESFEM3_SHELL_COMB_S = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_COMB_S", .Text = "RESFEM3 SHELL COMB S"}
+        Me.TOG_RESFEM3_SHELL_uxy = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_uxy", .Text = "RESFEM3 SHELL uxy"}
+        Me.TOG_FEMprin_FAILRAT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMprin_FAILRAT", .Text = "FEMprin FAILRAT"}
+        Me.TOG_FEMprin_LoadAngle = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMprin_LoadAngle", .Text = "FEMprin LoadAngle"}
+        Me.Separator187 = New Elegant.Ui.Separator() With {.Name = "Separator187"}
+        Me.SPLT_EC7_2023 = New Elegant.Ui.SplitButton() With {.Name = "SPLT_EC7_2023", .Text = "EC7 2023"}
+        Me.PopupMenu129 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu129"}
+        Me.BTN_SCODES_EC7_23_CC1 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_EC7_23_CC1", .Text = "SCODES EC7 23 CC1"}
+        Me.BTN_SCODES_EC7_23_CC2 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_EC7_23_CC2", .Text = "SCODES EC7 23 CC2"}
+        Me.BTN_SCODES_EC7_23_CC3 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_EC7_23_CC3", .Text = "SCODES EC7 23 CC3"}
+        Me.BTN_HEELBLOCKS = New Elegant.Ui.Button() With {.Name = "BTN_HEELBLOCKS", .Text = "HEELBLOCKS"}
+        Me.TOG_FEM3D_HIDE_SOILZONES = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_HIDE_SOILZONES", .Text = "FEM3D HIDE SOILZONES"}
+        Me.TOG_DRAW_Utility2D = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_Utility2D", .Text = "DRAW Utility2D"}
+        Me.DRP_HYDFRAC_RES = New Elegant.Ui.DropDown() With {.Name = "DRP_HYDFRAC_RES", .Text = "HYDFRAC RES"}
+        Me.PopupMenu130 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu130"}
+        Me.TOG_HDD_RES_Pmax = New Elegant.Ui.ToggleButton() With {.Name = "TOG_HDD_RES_Pmax", .Text = "HDD RES Pmax"}
+        Me.TOG_HDD_RES_Ufluid = New Elegant.Ui.ToggleButton() With {.Name = "TOG_HDD_RES_Ufluid", .Text = "HDD RES Ufluid"}
+        Me.BTN_HDD_Calc3D = New Elegant.Ui.Button() With {.Name = "BTN_HDD_Calc3D", .Text = "HDD Calc3D"}
+        Me.Separator1888 = New Elegant.Ui.Separator() With {.Name = "Separator1888"}
+        Me.BTN_HDD_CALCULATE_3D = New Elegant.Ui.Button() With {.Name = "BTN_HDD_CALCULATE_3D", .Text = "HDD CALCULATE 3D"}
+        Me.SPLT_HDD_2D = New Elegant.Ui.SplitButton() With {.Name = "SPLT_HDD_2D", .Text = "HDD 2D"}
+        Me.PopupMenu131 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu131"}
+        Me.BTN_HDD_OPTS_2D = New Elegant.Ui.Button() With {.Name = "BTN_HDD_OPTS_2D", .Text = "HDD OPTS 2D"}
+        Me.BTN_HDD_CALC_2D = New Elegant.Ui.Button() With {.Name = "BTN_HDD_CALC_2D", .Text = "HDD CALC 2D"}
+        Me.TOG_HDD_RES_PullThrust = New Elegant.Ui.ToggleButton() With {.Name = "TOG_HDD_RES_PullThrust", .Text = "HDD RES PullThrust"}
+        Me.BTN_UtilitySections = New Elegant.Ui.Button() With {.Name = "BTN_UtilitySections", .Text = "UtilitySections"}
+        Me.TOG_RES_HDD_StressCheck = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RES_HDD_StressCheck", .Text = "RES HDD StressCheck"}
+        Me.TOG_RES_HDD_Settlement = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RES_HDD_Settlement", .Text = "RES HDD Settlement"}
+        Me.TOG_RES_HDD_Pmin = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RES_HDD_Pmin", .Text = "RES HDD Pmin"}
+        Me.BTN_SOE_AI_OPTS = New Elegant.Ui.RibbonTabPage() With {.Name = "BTN_SOE_AI_OPTS", .Text = "SOE AI OPTS"}
+        Me.RibbonGroup34_AI_OPTS = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup34_AI_OPTS", .Text = "34 AI OPTS"}
+        Me.SPLIT_AI_EXC = New Elegant.Ui.SplitButton() With {.Name = "SPLIT_AI_EXC", .Text = "SPLIT AI EXC"}
+        Me.PopupMenu132 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu132"}
+        Me.BTN_AI_SOE_CALC = New Elegant.Ui.Button() With {.Name = "BTN_AI_SOE_CALC", .Text = "AI SOE CALC"}
+        Me.BTN_AI_SOE_OPTS = New Elegant.Ui.Button() With {.Name = "BTN_AI_SOE_OPTS", .Text = "AI SOE OPTS"}
+        Me.DRP_HDD_STRESS_CHECKS = New Elegant.Ui.DropDown() With {.Name = "DRP_HDD_STRESS_CHECKS", .Text = "HDD STRESS CHECKS"}
+        Me.PopupMenu133 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu133"}
+        Me.TOG_HDD_STR_NONE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_HDD_STR_NONE", .Text = "HDD STR NONE"}
+        Me.TOG_HDD_STR_MAX = New Elegant.Ui.ToggleButton() With {.Name = "TOG_HDD_STR_MAX", .Text = "HDD STR MAX"}
+        Me.LST_Sections = New System.Windows.Forms.ListView() With {.Name = "LST_Sections", .Location = New System.Drawing.Point(3, 3)}
+        Me.AddAsNewSectionToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "AddAsNewSectionToolStripMenuItem", .Text = "AddAsNewSection"}
+        Me.CopySectionToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "CopySectionToolStripMenuItem", .Text = "CopySection"}
+        Me.PasteSectionToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "PasteSectionToolStripMenuItem", .Text = "PasteSection"}
+        Me.Transparent_HScrollBar1 = New Elegant.Ui.VerticalScrollBar() With {.Name = "Transparent_HScrollBar1"}
+        Me.btnAddTieback3 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddTieback3", .Text = "AddTieback3"}
+        Me.btnAddRaker2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddRaker2", .Text = "AddRaker2"}
+        Me.btnAddSlab2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddSlab2", .Text = "AddSlab2"}
+        Me.btnAddFixed2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddFixed2", .Text = "AddFixed2"}
+        Me.btnAddSpring2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddSpring2", .Text = "AddSpring2"}
+        Me.btnAddWalerSupport2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddWalerSupport2", .Text = "AddWalerSupport2"}
+        Me.btnAddHeelblock2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddHeelblock2", .Text = "AddHeelblock2"}
+        Me.btnAddStrut3 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddStrut3", .Text = "AddStrut3"}
+        Me.btnAddStripSurcharge2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddStripSurcharge2", .Text = "AddStripSurcharge2"}
+        Me.btnAddSurfaceLineLoad = New Elegant.Ui.ToggleButton() With {.Name = "btnAddSurfaceLineLoad", .Text = "AddSurfaceLineLoad"}
+        Me.RBTN_ShowDiagrams = New Elegant.Ui.Button() With {.Name = "RBTN_ShowDiagrams", .Text = "ShowDiagrams"}
+        Me.TOG_Clough = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Clough", .Text = "Clough"}
+        Me.TOG_CloughUseMod = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CloughUseMod", .Text = "CloughUseMod"}
+        Me.RBTM_Water_Transient = New Elegant.Ui.Button() With {.Name = "RBTM_Water_Transient", .Text = "Water Transient"}
+        Me.RTXT_EQ_Ax = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_EQ_Ax"}
+        Me.RTXT_EQ_Az = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_EQ_Az"}
+        Me.TOG_Settle_Calc = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Settle_Calc", .Text = "Settle Calc"}
+        Me.RibbonDrop_Drive = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_Drive", .Text = "Drive"}
+        Me.RibbonDrop_Resist = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_Resist", .Text = "Resist"}
+        Me.RibbonDrop_AnalysisType = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_AnalysisType", .Text = "AnalysisType"}
+        Me.LABEL_SOILCODE = New Elegant.Ui.Label() With {.Name = "LABEL_SOILCODE", .Text = "EL SOILCODE"}
+        Me.RBTN_DriveFluidPressures = New Elegant.Ui.Button() With {.Name = "RBTN_DriveFluidPressures", .Text = "DriveFluidPressures"}
+        Me.TXT_Tieback_FS_STR = New Elegant.Ui.TextBox() With {.Name = "TXT_Tieback_FS_STR"}
+        Me.btnDrawWalerBeam2 = New Elegant.Ui.ToggleButton() With {.Name = "btnDrawWalerBeam2", .Text = "DrawWalerBeam2"}
+        Me.CHK_SoilNailTestQskin = New Elegant.Ui.CheckBox() With {.Name = "CHK_SoilNailTestQskin", .Text = "SoilNailTestQskin"}
+        Me.CHK_CalculateGEOaxial = New Elegant.Ui.CheckBox() With {.Name = "CHK_CalculateGEOaxial", .Text = "CalculateGEOaxial"}
+        Me.TOG_ShowGlobalAxes = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ShowGlobalAxes", .Text = "ShowGlobalAxes"}
+        Me.TOG_RES_AI_SHOW_DX_PREDICT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RES_AI_SHOW_DX_PREDICT", .Text = "RES AI SHOW DX PREDICT"}
+        Me.TOG_IGNORE_SUP_ELEMENTS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_IGNORE_SUP_ELEMENTS", .Text = "IGNORE SUP ELEMENTS"}
+        Me.TOG_DrawBasementWall = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawBasementWall", .Text = "DrawBasementWall"}
+        Me.TOG_SupportElements = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SupportElements", .Text = "SupportElements"}
+        Me.TOG_GEN_AI_AllDesignSections = New Elegant.Ui.ToggleButton() With {.Name = "TOG_GEN_AI_AllDesignSections", .Text = "GEN AI AllDesignSections"}
+        Me.TOG_GEN_AI_CalculateDS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_GEN_AI_CalculateDS", .Text = "GEN AI CalculateDS"}
+        Me.TOG_UsePlasticModulusSheetPiles = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UsePlasticModulusSheetPiles", .Text = "UsePlasticModulusSheetPiles"}
+        Me.TOG_NoWalls = New Elegant.Ui.ToggleButton() With {.Name = "TOG_NoWalls", .Text = "NoWalls"}
+        Me.TOG_BIM_ExportGroundSurfaceAsSLAB = New Elegant.Ui.ToggleButton() With {.Name = "TOG_BIM_ExportGroundSurfaceAsSLAB", .Text = "BIM ExportGroundSurfaceAsSLAB"}
+        Me.SPLT_Reports = New Elegant.Ui.SplitButton() With {.Name = "SPLT_Reports", .Text = "Reports"}
+        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Ribbon1, Me._PanelMain})
+        Me.Ribbon1.TabPages.AddRange(New System.Windows.Forms.TabPage() {Me.RibbonTabPage6, Me.RibbonTabPage1, Me.RibbonTabPage2, Me.RibbonTabPage5, Me.RibbonTabPage7, Me.RibbonTabPage9, Me.RibbonTabPage10, Me.RibbonTabPage11, Me.RibbonTabPage12, Me.RibbonTabPage13, Me.RibbonTabPageOptimize, Me.RibbonSlope, Me.RibbonTabPageMSE, Me.RibbonTabPage3, Me.RibbonTabPage4, Me.RibbonTabPage8, Me.TabSensitivity, Me.TabMonitoring, Me.RibbonTab3D, Me.RibbonTabPageFEM3D, Me.RibbonTabPage14, Me.BTN_SOE_AI_OPTS})
+        Me.RibbonTabPage1.Controls.AddRange(New System.Windows.Forms.Control() {Me.panelInfo})
+        Me.RibbonTabPage5.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroupPanel19, Me.RibbonGroupPanel32, Me.RibbonGroupPanel1})
+        Me.RibbonGroupPanel1.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnProjectInfo, Me.BTN_MoveModel, Me.btnDesignSectionInfo, Me.btnEditSection})
+        Me.RibbonTabPage13.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup_ACT, Me.RibbonGroup7, Me.RibbonGroup8, Me.RibbonGroup9, Me.RibbonGroup13, Me.RibbonGroupPanel7, Me.RibbonGroupPanel17, Me.RibbonGroup16, Me.RibbonGroupPanel16, Me.RibbonGroupPanel18, Me.RibbonGroupPanel25, Me.RibbonGroupPanel_EQ1, Me.RibbonGroupPanel_EQ2, Me.RibbonGroupPanel_EQ3, Me.RibbonGroupPanel_EQ4, Me.RibbonGroup28, Me.RibbonGroup29, Me.RibbonGroup30, Me.RibbonGroupPanel_WallFriction, Me.RibbonGroup_Conventional_Methods, Me.RibbonGroupPanel24, Me.RibbonGroup_Results_Stability, Me.RBTN_Results_Moment, Me.RibbonGroup36, Me.RibbonGroup_Results_SoilMass, Me.RibbonGroup38, Me.RibbonGroup44, Me.RibbonGroup45, Me.RibbonGroup46, Me.RibbonGroupBefRawData, Me.RibbonGroup_Conventional_WallEmbed, Me.RibbonGroup_Paratie_Zcut, Me.RibbonGroup_Conventional_Basal, Me.RibbonGroup53, Me.RibbonGroup54, Me.RibbonGroup55, Me.RibbonGroup56, Me.RibbonGroup_Conventional_OptimizeToe, Me.RibbonGroup58, Me.RibbonGroup59})
+        Me.RibbonTabPage13.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup60, Me.RibbonGroup61, Me.RibbonGroup62, Me.RibbonGroup63, Me.RibbonGroup64, Me.RibbonGroup65, Me.RibbonGroup66, Me.RibbonGroupPanel46, Me.RibbonGroup1, Me.RibbonGroup6, Me.RGROUP_PARATIE_FS, Me.RibbonGroup14, Me.GROUP_Cracking, Me.RibbonGroup15})
+        Me.RibbonGroup7.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnDesignSectionView, Me.btnDesignSectionAdd, Me.btnDeleteSection})
+        Me.RibbonGroup13.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label18, Me.btnSettings, Me.RBTN_Activate, Me.Button1})
+        Me.RibbonGroupPanel25.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_StatisticalSoilParam, Me.CHK_UseSoilBond})
+        Me.RibbonGroupPanel_EQ1.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_UseSeismic})
+        Me.RibbonGroupPanel_EQ4.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label4, Me.Label7, Me.Label5, Me.Label6, Me.RibbonDrop_EQ_Method, Me.RibbonButton6, Me.CHK_EQ_FromHexc, Me.RTXT_EQ_B, Me.RBTN_EQ_PAR_Water, Me.RBTN_EQ_EditParatie})
+        Me.RibbonGroupPanel24.Controls.AddRange(New System.Windows.Forms.Control() {Me.TXT_DeltaZ, Me.LabelDummy6, Me.Label10, Me.Label15, Me.Separator5, Me.RibbonDrop_Wall1_D, Me.RibbonDrop_Drive_FrictionMode, Me.RibbonDrop_RES_FrictionMode, Me.RTXT_Wall1_D, Me.Separator4, Me.RibbonDrop_Wall2_D, Me.RibbonDrop_Drive_FrictionMode2, Me.RibbonDrop_RES_FrictionMode2, Me.RTXT_Wall2_D, Me.RibbonDrop_SupportModel, Me.RibbonDropDown_Cantilever, Me.RBTN_StageMethods})
+    End Sub
+
+    Private Sub InitializeComponentPart7()
+        Me.RibbonGroup_Results_Stability.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_Results_WallFS, Me.RBTN_Results_Global, Me.RBTN_Results_GlobalContours, Me.RBTN_Results_GlobalSlices})
+        Me.RBTN_Results_Moment.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_Results_WallM, Me.RBTN_Results_Shear, Me.RBTN_Results_Displacement, Me.RBTN_Results_SupportR})
+        Me.RibbonGroup36.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_Results_Sht_Wall, Me.RBTN_Results_Svt_Wall, Me.RBTN_Results_Sve_Wall, Me.RBTN_Results_q, Me.RBTN_Results_EQ, Me.RBTN_Results_Uwall})
+        Me.RibbonGroup_Results_SoilMass.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_Results_Ucontours, Me.RBTN_Results_Whead, Me.RBTN_Results_WaterGrid, Me.RBTN_Results_UpliftFS, Me.RBTN_Results_SVTcontours, Me.RBTN_Results_SveContours})
+        Me.RibbonGroup38.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_Results_ShowMinMax, Me.RBTN_Results_Envelope})
+        Me.RibbonGroup45.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_ShowWarnings, Me.RBTN_ShowSummaryALL, Me.RBTN_ShowSummary})
+        Me.RibbonGroup46.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_Print_Screen})
+        Me.RibbonGroupBefRawData.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_PAR_ShowInput, Me.RBTN_PAR_ShowOutput, Me.RBTN_PAR_ShowXYE, Me.CHK_Paratie_CopyToDirectory})
+        Me.RibbonGroup53.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_UseZcut, Me.TXT_Zcut})
+        Me.RibbonGroup60.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonDrop_SteelCode_Allow, Me.RDROP_STR_Standard, Me.RBTN_CONC_Code, Me.CHK_Use_WallFS, Me.CHK_IncludeAxial, Me.RTXT_Wall_STR_FS, Me.RBTN_OptimizeOptions, Me.CHK_Optimize_Supports, Me.CHK_Optimize_Wall, Me.CHK_Toe_AutoDesign, Me.TXT_ToeMinFS, Me.RTXT_TOE_DL})
+        Me.RibbonGroup61.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnGRID, Me.btnAxesOnOff, Me.btnSNAP, Me.btnSnapOption})
+        Me.RibbonGroup62.Controls.AddRange(New System.Windows.Forms.Control() {Me.ToolBarButton45N, Me.ToolBarButton46N, Me.ToolBarButton47N, Me.ToolBarButton48N})
+        Me.RibbonGroup63.Controls.AddRange(New System.Windows.Forms.Control() {Me.ToolBarButton45NN, Me.ToolBarButton46NN, Me.ToolBarButton47NN, Me.TLB_ShowAssumptions, Me.TLB_ShowKaKp})
+        Me.RibbonGroup64.Controls.AddRange(New System.Windows.Forms.Control() {Me.TLSTR_TopView, Me.TLSTR_2Dplan, Me.TLSTR_3D})
+        Me.RibbonGroup65.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label19, Me.CBX_DrawItemToGraphics})
+        Me.RibbonGroup66.Controls.AddRange(New System.Windows.Forms.Control() {Me.MNU_Gen3D, Me.RBTN_CostOptions, Me.CHK_Cost_Calc, Me.CHK_Schedule_Use, Me.RBTN_Crews, Me.RBTN_StageTimes, Me.RBTN_Expenses, Me.ListBoringDS, Me.RTXT_SurfaceEL_EL, Me.RTXT_SurfaceEL_Center, Me.RTXT_SurfaceEL_R, Me.Separator6, Me.RibbonDrop_SurfaceOptions, Me.RTXT_Water_Left, Me.RTXT_Water_Center, Me.RTXT_Water_Right, Me.BTN_Stage_Add, Me.Label1, Me.RibbonDrop_DrainedMode, Me.Panel4, Me.ButtonGroup1, Me.RBTN_Show_CF, Me.RBTN_Show_Dim, Me.RBTN_Show_Assumptions, Me.RBTN_ShowXY, Me.btnAxesOn2, Me.RBTN_Snap, Me.RBTN_ZoomIn, Me.RBTN_ZoomOut, Me.RBTN_ZoomAll, Me.ButtonGroup2, Me.LabelCalculate, Me.listMeasurementUnits, Me.listLanguages, Me.LAB_L2, Me.LAB_L5})
+        Me._PanelMain.Controls.AddRange(New System.Windows.Forms.Control() {Me.SplitContainerMain})
+        Me.SplitContainerMain.Panel1.Controls.AddRange(New System.Windows.Forms.Control() {Me.ToolStrip1, Me.TREE_ALL})
+        Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Tool_select, Me.Tool_Erase, Me.Tool_Split, Me.Tool_Tieback, Me.Tool_Strut, Me.Tool_Raker, Me.Tool_Slab, Me.Tool_FixedSupport, Me.Tool_Spring, Me.Tool_Surcharge, Me.Tool_PointLoad, Me.Tool_AddWallSurcharge, Me.Tool_AddWallLineLoad, Me.Tool_DrawLine, Me.Tool_Footing, Me.Tool_AddBldg, Me.Tool_Excavate, Me.Tool_Backfill, Me.Tool_AutoDesign})
+        Me.SplitContainerMain.Panel2.Controls.AddRange(New System.Windows.Forms.Control() {Me.SplitContainerCenter})
+        Me.SplitContainerCenter.Panel1.Controls.AddRange(New System.Windows.Forms.Control() {Me.TabControlDesignSection})
+        Me.ApplicationMenu1.Items.AddRange(New System.Windows.Forms.Control() {Me.ButtonNew, Me.ButtonOpen, Me.ButtonSave, Me.ButtonImport, Me.ButtonPrint})
+        Me.SplitContainerCenter.Panel2.Controls.AddRange(New System.Windows.Forms.Control() {Me.TabControl4})
+        Me.TabControl4.TabPages.AddRange(New System.Windows.Forms.TabPage() {Me.TabPage15, Me.TabPage16})
+        Me.TabPage15.Controls.AddRange(New System.Windows.Forms.Control() {Me.TXT_Anal_PRG})
+        Me.TabPage16.Controls.AddRange(New System.Windows.Forms.Control() {Me.TXT_CalgMSG, Me.CHK_UseWall, Me.ProgressBar1, Me.Panel6})
+        Me.ButtonGroup2.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnCalcSelected, Me.btnCalcAll})
+        Me.CNTM_Tab.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripMenuItem1})
+        Me.CNTM_Right.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.CNTM_R_Add, Me.CNTM_R_Del, Me.CNTM_R_Act, Me.CNTM_R_Deact})
+        Me.CNTM_Sections.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MNU_Sections_Edit, Me.MNU_Section_Add, Me.MNU_Section_DEL, Me.MNU_Section_VIEW, Me.Tool_DES_Support})
+        Me.PopupMenu1.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_EQ_Semirigid, Me.RBTM__EQ_RichardsShi, Me.RBTM_EQ_WoodAuto, Me.RBTM_EQ_User})
+        Me.PopupMenu2.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_EQ_PAR_Pervious, Me.RBTM_EQ_PAR_Impervious})
+        Me.PopupMenu3.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_Analysis_Conventional, Me.RBTM_Analysis_Paratie})
+        Me.PopupMenu6.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_Drained_Drained, Me.RBTM_Drained_Undrained, Me.RBTM_Drained_SelectUndrained})
+        Me.PopupMenu7.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_Water_Hydrostatic, Me.RBTM_Water_SimpleFlow, Me.RBTM_Water_Flownet, Me.RBTM_Water_UserMode})
+        Me.PopupMenu8.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_DR_D_No, Me.RBTM_DR_D_Coulomb})
+        Me.PopupMenu9.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_RES_D_Ignore, Me.RBTM_RES_D_Coulomb, Me.RBTM_RES_D_Caquot, Me.RBTM_RED_D_Lancellotta})
+        Me.PopupMenu10.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_DR_D_No2, Me.RBTM_DR_D_Coulomb2})
+        Me.PopupMenu11.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_RES_D_Ignore2, Me.RBTM_RES_D_Columb2, Me.RBTM_RES_D_Caquot2, Me.RBTM_RES_D_Lancellotta2})
+        Me.PopupMenu12.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_Drive_Ka, Me.RBTM_Drive_Ko, Me.RBTM_Drive_Peck, Me.RBTM_Drive_CustomTrap, Me.RBTM_Drive_FHWA, Me.RBTM_Drive_TwoStep, Me.RBTM_Drive_User})
+        Me.PopupMenu13.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_SupportMode_Normal, Me.RBTM_SupportMode_Trib})
+        Me.PopupMenu14.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_CANT_Free, Me.RBTM_CANT_Fixed})
+        Me.PopupMenu15.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_DR_Below_Normal, Me.RBTM_DR_Below_Zero, Me.RBTM_DR_Below_Ka})
+        Me.PopupMenu16.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_RES_Kp, Me.RBTM_RES_Ko, Me.RBTM_RES_KoMult, Me.RBTM_RES_KpDivide, Me.RBTM_Analysis_Both})
+        Me.PopupMenu17.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_WALL1_D_No, Me.RBTM_WALL1_D_PerCent, Me.RBTM_WALL1_D_SetD})
+        Me.PopupMenu18.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_WALL2_D_No, Me.RBTM_WALL2_D_PerCent, Me.RBTM_WALL2_D_Set})
+        Me.PopupMenu19.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_Change_Add, Me.RBTM_Change_EraseStageAll, Me.RBTM_Change_EraseAll})
+        Me.PopupMenu20.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_ALL_EC3_2007, Me.RBTM_ALL_ASD9, Me.RBTM_ALL_LRFD13th, Me.RBTM_ALL_Italian_UNI, Me.RBTM_ALL_BS_Steel, Me.RBTM_ALL_Other})
+        Me.PopupMenu21.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_CONC_E207, Me.RBTM_CONC_ACI2008, Me.RBTM_CONC_EC2_1993, Me.RBTM_CONC_ACI2002})
+        Me.PopupMenu22.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_Surface_Reset, Me.RBTM_Surface_LeftLevel, Me.RBTM_Surface_RightLevel, Me.RBTM_Surface_Table, Me.RBTM_Surface_LeftBench, Me.RBTM_Surface_LeftSlope, Me.RBTM_Surface_RightBench, Me.RBTM_Surface_RightSlope, Me.RBTM_ALLother_EC3_1993, Me.RBTM_ALLother_LRFD2nd, Me.RBTM_ALLother_LRFD2000, Me.RBTM_ALLother_AASHTO_ASD, Me.RBTM_ALLother_AASHTO_ULT00, Me.Separator12})
+        Me.PopupMenu23.Items.AddRange(New System.Windows.Forms.Control() {Me.RTB_Base, Me.RTB_AutoItalian, Me.RTB_AutoCanadian, Me.RTB_AutoToRock, Me.RTB_AutoToEL})
+        Me.RibbonGroupPanel46.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_Results_Cost, Me.RBTN_Results_Time, Me.RBTN_Results_Tables, Me.Panel7, Me.LAB_W_R, Me.LAB_W_C, Me.LAB_W_L, Me.Panel8, Me.Label2, Me.LAB_CenterEL, Me.Label8, Me.RBTN_Results_Settlement})
+        Me.PopupMenu24.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_STR_Standard_0, Me.RBTM_STR_Standard_1, Me.RBTM_STR_Standard_2})
+        Me.RibbonGroup1.Controls.AddRange(New System.Windows.Forms.Control() {Me.RDROP_Legend, Me.MNU_DIS_MOM_SHEAR, Me.MNU_DIS_PRESSURES, Me.RDROP_DisplayResults, Me.ButtonGroup3, Me.ButtonGroup4, Me.ButtonGroupSeismAx, Me.ButtonGroupSeismicAz, Me.ButtonGroup5, Me.LabelConventionalSeismic, Me.LabelMeshDelta, Me.ButtonGroup6, Me.LabelCopyFileInWD, Me.ButtonGroup7, Me.LabelCalculateCosts, Me.ButtonGroup8, Me.LabelEstimateProjSch, Me.ButtonGroupWallEmb, Me.LabelOptimizeWallEmb, Me.Separator29, Me.TOG_DisplayRatiosAsDiagrams, Me.RBTM_ALL_NTC_2008, Me.Separator30, Me.Separator31, Me.RBTM_CONC_NTC2008, Me.Separator32, Me.RBTM_EQ_PAR_Auto, Me.BTN_CloseProgram})
+        Me.PopupMenu26.Items.AddRange(New System.Windows.Forms.Control() {Me.MNU_LegendOn, Me.MNU_LegendOff, Me.MNU_DIS_M_Lines, Me.MNU_DIS_M_Shade})
+        Me.PopupMenu27.Items.AddRange(New System.Windows.Forms.Control() {Me.MNU_DIS_PRESS_Lines, Me.MNU_DIS_PRESS_LinesArrows, Me.MNU_DIS_PRESS_Fill_Arrows, Me.MNU_DIS_PRESS_Fill})
+        Me.PopupMenu28.Items.AddRange(New System.Windows.Forms.Control() {Me.MNU_DIS_LeftRight, Me.MNU_DIS_Left, Me.MNU_DIS_Right, Me.MNU_DIS_Over})
+        Me.LST_Sections.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.ColumnHeader1, Me.ColumnHeader2, Me.ColumnHeader3, Me.ColumnHeader4})
+        Me.RibbonGroup6.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_WhatIsNew, Me.BTN_EditMaxPassivePressureLimit, Me.Separator33, Me.BTN_DoNotPerformWallSTR, Me.Separator34, Me.BTN_HighSeismicCriteria})
+        Me.RGROUP_PARATIE_FS.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_UseParatieConventionalFS, Me.BTN_recentFiles})
+        Me.RecentFilesPopup.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_OpenHelpManual})
+        Me.RibbonGroup14.Controls.AddRange(New System.Windows.Forms.Control() {Me.Button2, Me.Button3})
+        Me.GROUP_Cracking.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_UseLongTerm, Me.TXT_CrackLongTerm, Me.TXT_CrackShortTerm, Me.Separator35, Me.TOG_OptimizeWedge, Me.Separator36, Me.TOG_KaC1, Me.TOG_KpC1, Me.Separator37, Me.TOG_KaC2, Me.TOG_KpC2, Me.BTN_OpenDocsWeb})
+        Me.RibbonGroup15.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_OpenExamplesClassic, Me.BTN_OpenExamplesNL, Me.ButtonGroup11, Me.CHK_IgnoreComments, Me.LAB_CommentsParatie, Me.BTN_OpenTheoryMan})
+        Me.RibbonTabPageOptimize.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup17, Me.RibbonGroup18, Me.Group_GEO_OPT, Me.RibbonGroup19})
+        Me.RibbonGroup17.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_DES_Support})
+        Me.RibbonGroup18.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_Redesign_Options, Me.BTN_WedgeOptions, Me.BTN_CustomLayers, Me.DRP_SlopeOther})
+        Me.PopupMenu37.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_customLayers, Me.BTN_ResetCustomLayers, Me.TOG_DrawCustomLayerLine, Me.RBTN_SlopeShowALL})
+        Me.PopupMenu38.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_SlopeArrows, Me.TOG_SlopeShowNormal, Me.TOG_SlopeShowWater, Me.TOG_SlopeShowShear, Me.TOG_SlopeShowSelected, Me.TOG_SlopeShowSliceVals, Me.TOG_SlopeShowInterslice, Me.TOG_SlopeShowCoord})
+        Me.Group_GEO_OPT.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_AutoDes_GEO_TB, Me.TOG_AutoDesignWall})
+        Me.RibbonSlope.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup48, Me.Ribbon_SLP_Draw, Me.RibbonGroup20, Me.Ribbon_SlopeCode, Me.RibbonGroup21, Me.RibbonGroup22, Me.RibbonGroup23, Me.Ribbon_SlopeCalculate, Me.Ribbon_Scracth, Me.RibbonGroup24})
+        Me.RibbonGroup48.Controls.AddRange(New System.Windows.Forms.Control() {Me.ButtonGroup10, Me.CHK_Slope_Use, Me.LabelPerformGlobalStability, Me.RBTN_Slope_Options, Me.Separator42, Me.BTN_SLP_ANALYSIS_OPT, Me.Separator39, Me.BTN_SlopeSurfaceType, Me.BTN_SLP_CENTER_OPT, Me.BTN_SLP_RAD_OPT, Me.Separator40, Me.TOG_SLOPE_Rsingle, Me.TOG_SLOPE_RADIUS_2P, Me.TOG_SLOPE_RECT, Me.TOG_DrawUserSlope, Me.TOG_SlopeDrawBlockPTS, Me.TOG_Slope_PickCenter})
+        Me.PopupMenu33.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_SLP_ANAL_MP, Me.TOG_SLP_ANAL_SPENCER, Me.TOG_StoreIntermediateSurfaces, Me.Separator41})
+        Me.PopupMenu34.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_SLP_CENTER_RECT})
+        Me.PopupMenu35.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_SLP_SUR_CIRCULAR, Me.BTN_SLP_SUR_CIRC_ACTW, Me.BTN_SLP_SUR_CIRC_PASW, Me.BTN_SLP_SUR_CIRC_ACTPASW, Me.Button6, Me.BTN_SLP_SUR_USER, Me.BTN_SLP_CENTER_PT, Me.Separator44, Me.BTN_SLP_CENTER_RECT_REL, Me.BTN_SLP_CENTER_PT_REL})
+        Me.PopupMenu36.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_SLP_RAD_SINGLE, Me.BTN_SLP_RAD_2P, Me.BTN_SLP_RAD_2VAL})
+        Me.Ribbon_SLP_Draw.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_SLP_SUR_BLOCK})
+        Me.Ribbon_SlopeCode.Controls.AddRange(New System.Windows.Forms.Control() {Me.Panel11, Me.LAB_SlopeCode, Me.ButtonGroup12, Me.CHK_UseSlopeCode, Me.Label12, Me.Separator7, Me.BTN_SelectSlopeCode})
+        Me.PopupMenu29.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_SCODES_GEN_EUR07, Me.Separator22, Me.BTN_SCODES_GEN_DM08})
+        Me.PopupMenu39.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_NailsIncludeShear, Me.BTN_NailsIgnoreShear, Me.Separator46, Me.BTN_SoilNails_External, Me.BTN_SoilNails_Internal})
+        Me.RibbonGroup21.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_TableSoilNails, Me.Separator47, Me.BTN_RepositionNails, Me.btnAddNail, Me.btnAddNailGroup, Me.Separator48, Me.BTN_NailsActivate, Me.BTN_NailsDeactivate, Me.Separator49, Me.BTN_NailsErase})
+        Me.RibbonGroup22.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_ImportDXF, Me.BTN_CPT})
+        Me.PopupMenu40.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_ImportGeologismiki, Me.BTN_ExtractCPTtoBorings, Me.Button4})
+        Me.RibbonGroup23.Controls.AddRange(New System.Windows.Forms.Control() {Me.DropSave, Me.DropOpen, Me.SPL_AdvancedNLoptions})
+        Me.PopupMenu42.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_Save2, Me.BTN_Open2})
+        Me.PopupMenu43.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_AdjustKoWithFR, Me.TOG_UseActualKaKPinParatie, Me.Separator51, Me.TOG_AllowSlaveTension})
+        Me.Ribbon_SlopeCalculate.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_SlopeCalculate, Me.Separator52, Me.btnWater, Me.DROP_CF_Table, Me.NUM_ResultAxesZ})
+        Me.PopupMenu44.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_DrawGWT, Me.TOG_DrawPorePressureLine, Me.Separator53, Me.RBTN_Water_DefineUserPress, Me.Separator54, Me.TOG_UseWaterLiner, Me.BTN_IntegrityCheck, Me.Separator55, Me.TOG_FR_OnClays1, Me.Separator56, Me.TOG_FR_OnClays2})
+        Me.PopupMenu4.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_CF_TAB_0, Me.TOG_CF_TAB_1, Me.TOG_CF_TAB_2, Me.TOG_CF_TAB_3, Me.Separator57, Me.TOG_CustomResultAxisPos})
+        Me.Ribbon_Scracth.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_OpenScratch, Me.Separator58, Me.BTN_SCODES_GEN_XP94, Me.Separator59, Me.BTN_SCODES_GEN_GR, Me.Separator60, Me.BTN_SCODES_GEN_DIN, Me.Separator61, Me.BTN_SCODES_GEN_AASHTO2010, Me.Separator62, Me.BTN_STRC_US_AASHTO, Me.Separator_SlopeType, Me.TOG_SLOPE_CHAR_0, Me.TOG_SLOPE_CHAR_1, Me.TOG_SLOPE_CHAR_2, Me.TOG_SLOPE_CHAR_3, Me.TOG_SLOPE_CHAR_4, Me.TOG_SLOPE_CHAR_5, Me.btnMoveUp, Me.btnMoveDown, Me.buttonAddBlankDS, Me.BTN_VisitPellavia})
+        Me.RibbonGroup24.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLT_Trench, Me.BTN_AnalyzeTrench})
+        Me.PopupMenu45.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_TrenchResults, Me.BTN_Trench_TableResults, Me.BTN_SaveAsVersion2011_1})
+        Me.RibbonTabPageMSE.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup25, Me.RibbonGroupMSE, Me.GRB_BatchOptions, Me.RibbonGroup26, Me.RibbonGroupFEM})
+        Me.RibbonGroup25.Controls.AddRange(New System.Windows.Forms.Control() {Me.SplitButton1, Me.TOG_Draw_SoilReinforcement, Me.TOG_DrawSoilReinforcementGroup, Me.btnDrawSoilNailFace})
+        Me.PopupMenu47.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_SoilR_PositionOnSurface, Me.BTN_SoilR_EraseAll})
+        Me.RibbonGroupMSE.Controls.AddRange(New System.Windows.Forms.Control() {Me.Tog_AddMSE, Me.SPLT_MSE_Options})
+        Me.PopupMenu48.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_EraseMSEwalls, Me.BTN_Tutorials})
+        Me.GRB_BatchOptions.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_PerformBatchTesting, Me.BTN_CompareBatchFiles, Me.Separator63, Me.Separator64, Me.btnToolExcavate2, Me.btnToolBackfill2, Me.Separator45, Me.DRP_ThrustMode, Me.DRP_ProblemType, Me.BTN_STR_MatChange2, Me.SPLT_ToeFS, Me.SPLT_Basal, Me.Panel2, Me.Panel1, Me.ButtonGroup9, Me.BTN_EstimateCost, Me.RBTN_EditBoring2, Me.SeparatorCPT, Me.SeparatorLoadAdvanced, Me.RBTN_ElasticLoadOoptions2, Me.editEditWall1, Me.btnEditWall2B, Me.RibbonDrop_WaterMode, Me.Separator76, Me.Separator78, Me.RDROP_AutoTB, Me.RibbonDrop_SCODE, Me.DRP_STAGES_DEL, Me.btnSoilTypes2, Me.BTN_SoilChangeCommands, Me.Separator80, Me.DropDown2, Me.Separator3, Me.BTN_WaleSections, Me.TOG_ADD_3DSTRUT, Me.BTN_Calculate3D_Frames, Me.BTN_Refresh3Dsupports, Me.TOG_ADD_3DANCHOR, Me.SPL_CodeOptions, Me.RibbonDrop_DR_BelowSub})
+        Me.GRB_BatchOptions.Controls.AddRange(New System.Windows.Forms.Control() {Me.DRP_BEAM_LEM})
+        Me.PopupMenu49.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_ThrustAuto, Me.BTN_Thrust_Man0, Me.BTN_Thrust_Man1})
+        Me.PopupMenu50.Items.AddRange(New System.Windows.Forms.Control() {Me.btnMaterialConcrete, Me.btnReinforcementSteel, Me.btnSteel, Me.Separator65, Me.btnMaterialUser, Me.btnMaterialTimber})
+        Me.PopupMenu51.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_ProblemType_Auto, Me.TOG_ProblemType_0, Me.TOG_ProblemType_1, Me.TOG_ProblemType_3, Me.Separator66, Me.BTN_LinkDS, Me.TOG_ProblemType_2})
+        Me.PopupMenu52.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_Edit_STRmatChanges, Me.BTN_STRmatChange_Erase, Me.BTN_STRmatChange_EraseAll})
+        Me.PopupMenu53.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_ToeFS_passive, Me.TOG_ToeFS_Rotation, Me.TOG_ToeFS_Length})
+        Me.PopupMenu54.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_BasalFS, Me.btnAddWallSurcharge2, Me.btnAddWallLineLoad2, Me.Separator75, Me.btnDrawMoment2, Me.btnAddPrescribed2, Me.Separator77, Me.btnAddBuilding2, Me.btnDrawFooting2, Me.btnAdd3Dsurcharge})
+        Me.Panel6.Controls.AddRange(New System.Windows.Forms.Control() {Me.TabGeneral})
+        Me.TabGeneral.TabPages.AddRange(New System.Windows.Forms.TabPage() {Me.TabPage1, Me.TAB_TREEVIEW, Me.Tab3D})
+        Me.TabPage1.Controls.AddRange(New System.Windows.Forms.Control() {Me.GRB_LowerViewDraw})
+        Me.TAB_TREEVIEW.Controls.AddRange(New System.Windows.Forms.Control() {Me.ToolStrip2, Me.GRB_Locale})
+        Me.ToolStrip2.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Tool_select2, Me.Tool_Erase2, Me.Tool_Split2, Me.Tool_Excavate2, Me.Tool_Backfill2, Me.MNU_AddNewLinkedSectionToolStripMenuItem})
+        Me.CNTM_WallOptions.Items.AddRange(New System.Windows.Forms.Control() {Me.btn_Draw_Wall_Element_Left, Me.btn_Draw_Wall_Element_Right})
+        Me.PopupMenu58.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_AddLeftWallBeam})
+        Me.PopupMenu59.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_AddRightWallbeam, Me.Separator1, Me.BTN_EditLoadCombs, Me.BTN_LoadCombAssign})
+        Me.PopupMenu5.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_SCODE_None, Me.Separator9, Me.BTN_SelectSoilCode, Me.Separator20, Me.RBTM_SCODE_EUR1, Me.RBTM_SCODE_EUR2, Me.Separator10, Me.RBTM_SCODE_ITA1, Me.RBTM_SCODE_ITA2, Me.RBTM_SCODE_ITA3, Me.RBTM_SCODE_ITA5, Me.Separator11, Me.RBTM_SCODE_UseMulti, Me.Separator21, Me.BTN_CurrentSoilCodeSettings, Me.BTN_SCODES_GEN_PEN_DOT, Me.Separator79, Me.BTN_OptimizeAll, Me.BTN_ImportABIM, Me.RBTN_Hoop_Force, Me.RBTM_STR_Standard_4, Me.BTN_SaveAsVersion2012, Me.BTN_StageCalculations})
+        Me.PopupMenu60.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_Stage_Delete, Me.BTN_Stage_Insert, Me.BTN_Stage_Copy, Me.BTN_Stage_Paste})
+        Me.PopupMenu61.Items.AddRange(New System.Windows.Forms.Control() {Me.Separator83, Me.BTN_EditWall2, Me.Separator82, Me.BTN_EditTiebacks2, Me.BTN_EditStruts2, Me.BTN_EditSlabs2, Me.BTN_EditHelical2, Me.BTN_EditWales2, Me.Separator81, Me.BTN_EditMaterials2, Me.Separator2, Me.BTN_SLP_SUR_AUTO})
+        Me.Tab3D.Controls.AddRange(New System.Windows.Forms.Control() {Me.TREE_3D, Me.GRB_3DWiz})
+        Me.PopupMenu62.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_BlackWhite3D, Me.BTN_3DExplode, Me.BTN_StartSettings, Me.BTN_SCODES_GEN_CALTRANS_12, Me.Button5, Me.Separator8, Me.BTN_SCODES_GEN_CALTRANS_12_MOD, Me.Separator50, Me.Separator84, Me.Separator38})
+        Me.PopupMenu63.Items.AddRange(New System.Windows.Forms.Control() {Me.Separator85, Me.BTN_LEM_Blum, Me.BTN_LEM_FHWA, Me.BTN_LEM_SIMPLE_SPAN_NEG, Me.BTN_WALL_NEG_MOMENT, Me.RBTM_Drive_AdaptiveApparent})
+        Me.RibbonGroup26.Controls.AddRange(New System.Windows.Forms.Control() {Me.Separator86, Me.Separator87, Me.BTN_IgnorePassiveOverDepth, Me.RBTN_Kp_USER, Me.BTN_Resist_PassiveSlope, Me.Separator89, Me.Separator88, Me.TOG_3D_SPLIT, Me.BTN_3D_Refresh, Me.TOG_HideWallElementResults, Me.TOG_ShowTiebackDims, Me.TOG_ShearStrength, Me.Separator91, Me.Separator90, Me.BTN_LEM_CT_SHORING_MANUAL, Me.RBTM_DR_Below_UserSlopes, Me.Separator92, Me.BTN_DR_UserPressureBelowGrade_Edit, Me.Separator93, Me.Separator94, Me.BTN_CALTRANS_SETTINGS, Me.SPLT_TEST_ActiveWedges, Me.BTN_DXF, Me.DRP_EQ_Mode_TwoWalls, Me.SPLT_NL_Arching, Me.PAN_WALL_DELTA_DRIVE1, Me.RTXT_Wall1_Ddrive, Me.PAN_WALL_DELTA_DRIVE2, Me.RTXT_Wall2_Drive, Me.LAB_WALL1_DELTA, Me.LAB_WALL2_DELTA, Me.Separator97, Me.TOG_UseRowesMethod, Me.SPLT_THRUST, Me.TXT_ToeMinFS_CANT, Me.BTN_HydWaleSections, Me.BTN_DRIVE_KaMULT, Me.Separator102, Me.RBTM_Water_BalanceThick, Me.Separator103})
+        Me.RibbonGroup26.Controls.AddRange(New System.Windows.Forms.Control() {Me.Separator104, Me.RBTM_Drained_TOTALSTRESS, Me.Separator105, Me.TOG_NetWaterPressures, Me.TOG_SLP_ANAL_ORDINARY, Me.RBTN_Results_ShTotal, Me.Separator106, Me.BTN_SLP_CENTER_PT_LOW_SUPPORT, Me.BTN_SLP_CENTER_PT_LOW_SUPPORT_R, Me.SPLT_TIEBACK_STR_MODE, Me.TOG_Speech, Me.BTN_Drive_GermanEAB, Me.SPL_BORING_SHOW, Me.Panel13, Me.Panel14, Me.Panel15, Me.Panel16, Me.Panel17})
+        Me.PopupMenu64.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_ActiveSearch2, Me.BTN_Test_AutoSearchPressures, Me.BTN_AutoThrustOptions, Me.BTN_PassiveSearch2, Me.Separator71, Me.TOG_Show_Ka_Kp_Searches})
+        Me.PopupMenu65.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_EQ_2_AUTO, Me.TOG_EQ_2_LEFT, Me.TOG_EQ_2RIGHT})
+        Me.PopupMenu66.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_NL_ARCH_YES, Me.TOG_NL_ARCH_NO, Me.Separator95, Me.TOG_WallDeltaDifferentDrive1, Me.TOG_WallDeltaDifferentDrive2, Me.Separator96})
+        Me.PopupMenu67.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_THRUST_AUTO, Me.TOG_THRUST_MANUAL, Me.TOG_THRUST_USER, Me.RBTM_STR_Standard_5, Me.BTN_DXF2, Me.BTN_TEST_ACTIVE_CUSTOM, Me.Separator98, Me.BTN_SheetPileCorrosion, Me.TOG_SLOPE_AUTO_SETLEFT, Me.TOG_SLOPE_AUTO_SETRIGHT, Me.BTN_HydStruts, Me.BTN_Drive_KaKo, Me.RBTM_Water_Balance, Me.BTN_CODEMODE_ASD1989, Me.BTN_TEST_PASSIVE_CUSTOM, Me.RBTN_Results_SHapparent, Me.Separator99, Me.TOG_Drive_Use3D, Me.BTN_3D_PressureSearchOptions, Me.Separator100, Me.TOG_3D_PassWedge, Me.Separator101, Me.TOG_UpdateSu})
+        Me.GRB_3DWiz.Controls.AddRange(New System.Windows.Forms.Control() {Me.ButtonGenerateTriangles, Me.ButtonGenerateHoloLink, Me.PAN_SPEECH})
+        Me.PopupMenu68.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_TB_STR_DEFAULT, Me.TOG_TB_STR_Custom, Me.TOG_TB_STR_CODE, Me.TOG_ShowSPT, Me.Separator74, Me.BTN_Est_FromSPT, Me.RBTM_STR_Standard_6, Me.TOG_FS_embed_Circ, Me.BTN_Settle3D, Me.BTN_DamageSettings})
+        Me.PAN_SPEECH.Controls.AddRange(New System.Windows.Forms.Control() {Me.TXT_Speech, Me.Panel21})
+        Me.PopupMenu46.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_BOR_EXACT, Me.BTN_BOR_SIDE, Me.BTN_BOR_SIDE_TABLE, Me.BTN_GenHoloItems, Me.TOG_CNmethodStiffness})
+        Me.RibbonGroupFEM.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_FEM_Uwater, Me.TOG_FEM_WaterH, Me.TOG_FEM_SVT, Me.TOG_FEM_SVE, Me.TOG_FEM_MESH, Me.TOG_FEM_ShE, Me.TOG_FEM_SHEAR, Me.TOG_FEM_DX, Me.TOG_FEM_DZ, Me.SeparatorFEM, Me.RBTM_Analysis_FEM, Me.RBTM_Analysis_FEM_LEM, Me.Separator107, Me.TOG_TOE_FS_UseTipResistance, Me.BTN_OPT_SUPPORT_LOCATIONS, Me.RBTM_RES_D_DM72, Me.RBTM_RES_D2_DM72, Me.Separator108, Me.TOG_FS_TIP_WEDGE, Me.TOG_FE_DEFORMED_MESH, Me.TOG_FE_YIELD_POINTS, Me.BTN_CheckUpdates, Me.RBTM_STR_Standard_1_CAN, Me.SeparatorDM, Me.BTN_ImpactLoads, Me.BTN_ViewInHoloDeepEX, Me.BTN_GetHoloDeepEX, Me.TOG_3D_SECTIONS, Me.Separator109, Me.TOG_EQ_ActiveCFS, Me.TOG_SLP_USERAUTOSTART, Me.TOG_SLP_DRAW_USERAUTOSTART, Me.TOG_EQ_MO_TO_ROCK, Me.BTN_MinDrivingPressures, Me.DRP_3D_DRAW, Me.MNU_UseRightWall, Me.Panel20, Me.CBX_PileAnalysisProfile, Me.BTN_EditPileAnalysisProfile, Me.Separator111})
+        Me.RibbonGroupFEM.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_ResetSurface3D_Anchors, Me.Separator112, Me.BTN_FEM_OPT, Me.Separator113, Me.TOG_FS_ROT_NETMETHOD, Me.Separator114, Me.Separator115, Me.BTN_PassiveSofteningOpt, Me.TOG_ADD_TRAIN_LOAD, Me.TOG_FEM_Uexcess, Me.Separator116, Me.BTN_EditBearingPlates, Me.BTN_SteppedWalls_Opt, Me.Separator117, Me.BTN_RollerLoads, Me.BTN_FEM_STAGE_OPTIONS, Me.DRP_Opt3D, Me.SPLT_CPT, Me.SPLT_STATISTICAL_RES, Me.BTN_SOIL_EST_MAP_DOWN, Me.BTN_SOIL_EST_MAP_UP, Me.Separator132_P, Me.RBTM_RES_D_EC7, Me.RBTM_RES_D_EC7_Orr, Me.Separator132bb, Me.RBTM_RES_D_EC72, Me.RBTM_RES_D_EC7_Orr2, Me.BTN_MODS, Me.BTN_Drive_AASHTO, Me.DRP_FEM_Arrows, Me.SPLT_BEARING_CAP, Me.TXT_FS_Shaft, Me.TXT_FS_Bearing, Me.Separator136, Me.TOG_UTL_CONTOURS_NO, Me.BTN_TUNNEL_SECTIONS, Me.Separator137, Me.TOG_DRAW_TUNNEL, Me.TOG_DRAW_TUNNEL_3D, Me.BTN_GEN_CONNECTIONS_3D})
+        Me.RibbonGroupFEM.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_DriveCTA, Me.Separator138, Me.TOG_EnableMultiThread, Me.BTN_Cancel, Me.BTN_GenerateEndPlatesStruts, Me.btn_save_xml, Me.btnTestXMLopen})
+        Me.CNTM_Right_3D.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.CNTM_R3D_ADD, Me.CNTM_R3D_DELETE, Me.CNTM_R3D_ACT, Me.CNTM_R3D_DEACT, Me.CNTM_R3D_Act_FromThisStage, Me.CNTM_R3D_DeactUpToStage, Me.MNU_Sections_AddAsNew, Me.AddAsNewSectionToolStripMenuItem, Me.CopySectionToolStripMenuItem, Me.PasteSectionToolStripMenuItem})
+        Me.PopupMenu69.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_DRAW_3D_WALESTRUTCONFIG, Me.TOG_DRAW_3D_PERIMETER, Me.TOG_3D_SNAP, Me.BTN_Calc3D_Settings, Me.BTN_Drive_WMATA, Me.Separator110, Me.BTN_LEM_WMATA})
+        Me.PopupMenu70.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_ADD_WALLRIGHT, Me.BTN_DELETE_WALL_RIGHT})
+        Me.PopupMenu71.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_OptSTRUTS3D_Exist, Me.Separator118, Me.BTN_Move3Dlevel, Me.Separator119, Me.BTN_3D_RENAME_STRUTS_WALERS, Me.Separator120, Me.BTN_3D_ActivatePreviousStage, Me.BTN_3D_DeactivatePreviousStage, Me.Separator121, Me.BTN_3D_ActivateNextStage, Me.BTN_3D_DeactNextStage, Me.Separator122, Me.Separator123, Me.BTN_3D_DeactivateCurrentStage, Me.BTN_3D_ActivateCurrentStage, Me.Separator3DaddDel, Me.BTN_3D_AddNewSupportLevel, Me.RBTM_Drive_TwoStepUser, Me.RBTM_Drive_NYC_DEP, Me.BTN_BelowExcNYCDEP, Me.BTN_TimberStrutSections, Me.BTN_TimberWaleSections, Me.Separator124, Me.TOG_Wall1_General, Me.TOG_Wall1_Temporary, Me.TOG_Wall1_Permanent, Me.Separator125, Me.TOG_Wall2_General, Me.TOG_Wall2_Temporary, Me.TOG_Wall2_Permanent, Me.Separator126, Me.BTN_Duration, Me.TOG_PartialConsolidation, Me.TOG_DrawTiedown, Me.TOG_DrawPinColumn, Me.TOG_DrawSlabElem, Me.ToggleButton1, Me.TOG_DrawPileElem, Me.RTB_AutoITA_EQ, Me.TOG_CANT_CALTRANS})
+        Me.PopupMenu71.Items.AddRange(New System.Windows.Forms.Control() {Me.Separator127, Me.TOG_DrawWallSegment3D, Me.TOG_DrawWaler3DonWallSeg, Me.BTN_AdvancedSoilEstimation, Me.BTN_ViewStatSoil})
+        Me.PopupMenu72.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_CPT_qt2, Me.TOG_CPT_SBTn2, Me.TOG_CPT_fs2, Me.TOG_CPT_u22})
+        Me.PopupMenu73.Items.AddRange(New System.Windows.Forms.Control() {Me.Separator128, Me.TOG_EST_DENSITY, Me.TOG_EST_FRICTION, Me.TOG_EST_Su, Me.TOG_EST_E, Me.Separator129, Me.TOG_EST_ShowPTvals, Me.TOG_EST_SHOW_LEGEND, Me.TOG_EST_DR, Me.TOG_EST_e50, Me.TOG_EST_Kreese, Me.TOG_OCR_EST, Me.TOG_EST_BONDS, Me.BTN_SOILEST_PLAN, Me.Separator130, Me.BTN_Atterberg_limits, Me.Separator131, Me.TOG_Show_AtterbergLimits, Me.BTN_OCR_TESTS, Me.TOG_Show_OCR_Tests, Me.TOG_TestsTableView})
+        Me.PopupMenu74.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_FEM_DISP_NO_ARROWS, Me.TOG_FEM_DISP_COMB, Me.TOG_FEM_DISP_DX, Me.TOG_FEM_DISP_DZ, Me.Separator132, Me.TOG_FEM_DISP_ARROWS_SHOWVALS, Me.RTB_AutoFHWA, Me.RTB_BS8081_1989, Me.BTN_AASHTO_GSBTW2, Me.BTN_AASHTO_GFRP2, Me.Separator133, Me.Separator134, Me.BTN_WaveOptions, Me.RBTN_Results_WavePressures, Me.BTN_WAVE_OPTS, Me.BTN_InsertWallOnLeft, Me.BTN_SCODES_GEN_BS_6349, Me.TOG_TIDAL})
+        Me.PopupMenu75.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_BC_Vesic_1973, Me.TOG_BC_Meyerhoff_1963, Me.TOG_BC_HANSEN_1970, Me.TOG_BC_EC7, Me.TOG_ADD_RAKER_PILE, Me.Separator135, Me.TOG_DAMAGE_COST_DO_NOT_PERFORM})
+        Me.TabSensitivity.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup10, Me.RIB_sensitivityResults, Me.RibbonGroup12})
+        Me.RibbonGroup10.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_SensitivityAnalysisOptions})
+        Me.RibbonGroup12.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_runSensitivity, Me.CBX_Sens_Variable, Me.TOG_FEM_PERFORM_C_PHI, Me.DRP_FE_SEC})
+        Me.PopupMenu76.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_DRAW_FE_SECTION, Me.TOG_FE_SECTIONS_HIDE, Me.BTN_SOE_FOOTINGS_NL, Me.TOG_DRAW_SOILZONE, Me.Separator140, Me.BTN_SOILZONES_ERASE})
+        Me.TabMonitoring.Controls.AddRange(New System.Windows.Forms.Control() {Me.RGB_SiteMaster, Me.RibbonGroup_INCL_Results, Me.RibbonGroupTimeline})
+        Me.RGB_SiteMaster.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_Open_SiteMaster, Me.BTN_INCL_Add})
+        Me.RibbonGroup_INCL_Results.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_ShowDisplacements})
+        Me.RibbonGroupTimeline.Controls.AddRange(New System.Windows.Forms.Control() {Me.Slide_Date, Me.BTN_AutoPlay, Me.CHK_UseTimeLine, Me.CBX_DisplacementType, Me.Panel27, Me.CBX_TimeInterval, Me.Panel28, Me.TXT_Wait, Me.Separator141, Me.DRP_INCL_CONTOURS, Me.SPLT_SENSOR_RESULTS, Me.Separator142b, Me.Separator142C, Me.TOG_INCL_DISP_NONE, Me.TOG_INCL_DISP_POLAR, Me.TOG_INCL_DISP_TOP_VIEW, Me.SPLT_CONNECT_SENSOR, Me.PAN_TIMELINE, Me.Panel26, Me.LAB_EndDate, Me.LAB_SelectedDate, Me.Label11BB, Me.LAB_DateStart2, Me.TOG_UPDATE_SENSOR_CALC, Me.Separator143B, Me.Separator143c, Me.TOG_SENS_STRESSCHECK_MAX, Me.TOG_SENS_STRESSCHECK_GEO, Me.TOG_SENS_STRESSCHECK_STR, Me.Separator143_DD, Me.BTN_ViewSensorsToBuildings, Me.BTN_AddSensorToExtStructreConnect, Me.SPLT_TOPO, Me.SPLT_TimeLine, Me.SPLT_SurfaceElevations, Me.DRP_TOPO_DS_VIEW, Me.SPLT_BuildingDamageCost, Me.DRP_DAMAGE_COST_CONTOURS, Me.SPLT_3D_WIZ})
+        Me.PopupMenu77.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_INCL_CONT_NONE, Me.TOG_INCL_CONT_POLAR, Me.TOG_INCL_CONT_X, Me.TOG_INCL_CONT_Y})
+        Me.PopupMenu78.Items.AddRange(New System.Windows.Forms.Control() {Me.Separator1423, Me.BTN_SensorConnectToSup, Me.Separator142})
+        Me.PopupMenu79.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_VIEW_BUILDING_ALERT_STATUS, Me.Separator1433, Me.BTN_InclMomentList, Me.TOG_InclMomentCalc, Me.TOG_InclinoMoment_ShowM, Me.TOG_InclinoMoment_ShowDX, Me.BTN_PassInclToStage, Me.Separator143, Me.TOG_InclinometerStageSelectDX, Me.TOG_INCL_SHOW_FITTEDDX, Me.TOG_SHOW_INCL_STAGE_MOMENT, Me.BTN_StageInclinoManualEdit})
+        Me.PopupMenu80.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_TOPO_ImportUpdatePTS, Me.BTN_SensorSummaryTable})
+        Me.PopupMenu81.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_EditTimeLineEvents, Me.BTN_EraseAllTimeLineEvents, Me.Separator144V, Me.BTN_CTIME_SHOW_ALL, Me.BTN_CTIME_SHOW_STAGE, Me.Separator144VV, Me.TOG_CTIME_ANCHORS, Me.TOG_CTIME_STRUTS, Me.TOG_CTIME_WALLS, Me.Separator144re, Me.BTN_TopoTemplatesEdit, Me.BTN_SaveSiteMasterProject, Me.Sep144, Me.BTN_SLOPE_CUSTOM_STAGE, Me.BTN_SlopeDoNotUseCustom, Me.BTN_ImportDeep2D, Me.BTN_Drive_Schnabel1982, Me.Separator1440, Me.TOG_Tunnel_Settlement, Me.TOG_Tunnel_Settlement_Consolidation, Me.Separator144})
+        Me.PopupMenu82.Items.AddRange(New System.Windows.Forms.Control() {Me.Separator145a, Me.TOG_SURFACEEL_DO_NOTSHOW, Me.TOG_SURFACEEL_SHADED_CONTOURS, Me.TOG_SURFACEEL_CONTOURS_ONLY, Me.TOG_SURFACEEL_SHADES_CONTOURS, Me.Separator145c, Me.TOG_SURFACEEL_POINTS, Me.BTN_GenSoilZoneWiz, Me.Separator145TT, Me.BTN_TopoGenGraphs, Me.BTN_TopoReportInstances, Me.Separator145AASD, Me.BTN_TOPO_AlertSets, Me.TOG_INCL_CONT_SETTLEMENT, Me.TOG_INCL_CONTOURS_INCLUDETOPO, Me.TOG_INCL_CONTOURS_INCLUDE_INCL, Me.Separator145t1, Me.BTN_ConnectTopoToDS})
+        Me.PopupMenu83.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_TOPO_DS_VIEW_CLEAR, Me.TOG_TOPO_DS_VIEW_Dxyz, Me.TOG_TOPO_DS_VIEW_DxDS, Me.TOG_TOPO_DS_VIEW_Dxy, Me.TOG_TOPO_DS_VIEW_Dz, Me.TOG_TOPO_DS_VIEW_Dx, Me.TOG_TOPO_DS_VIEW_Dy, Me.Separator145, Me.TOG_TOPO_STORE_DS_GRAPHS, Me.Separator146, Me.BTN_SensorConnect2D_New, Me.Separator147, Me.TOG_DS_ForceKaFactorAASHTO})
+        Me.PopupMenu84.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_Damage_Cost_Do_NotPerform, Me.Separator148, Me.TOG_Damage_Cost_Perform, Me.BTN_DamageCost_selectProfile, Me.Separator149, Me.BTN_DamageCostCalculateNow, Me.Separator150, Me.TOG_BDAMAGE_SHOW_COST_AVERAGE, Me.Separator151, Me.BTN_EXT_Damage_AllStructuresGlobal, Me.BTN_EXT_DamageIgnore})
+        Me.PopupMenu85.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_DAMAGE_COST_CONTOUR_NONE, Me.TOG_DAMAGE_COST_CONTOUR_AVERAGE_UNIT, Me.TOG_DAMAGE_COST_CONTOUR_COST95, Me.TOG_DAMAGE_COST_CONTOUR_TOTAL, Me.TOG_DAMAGE_COST_CONTOUR_TOTAL_95, Me.Separator152BB, Me.BTN_Extruded_STR_AdjustEL, Me.BTN_TOPO_AdjustWallPer, Me.BTN_TopoGraphsDark, Me.TOG_BDG_MultiThread, Me.BTN_DGM_COST_CALC})
+        Me.PopupMenu86.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_DRAW_2D_DESIGNSECTION, Me.TOG_TUNNEL_DS_QUICK_GEN, Me.Separator152_IMPGL, Me.BTN_ImportElevationsGoogle, Me.TOG_DrawSubwayAllignment, Me.BTN_ImportElevOpenStreet, Me.BTN_ImportTopo2, Me.TOG_ShowDTM_Triangulation, Me.TOG_DRAW_CROSS_SECTION, Me.Separator152CV, Me.TOG_DrawBoringOnMap, Me.TOG_POSITION_BORINGONMAP, Me.TOG_SHOW_3D_DXY, Me.TOG_DRAW_3D_EMBANKMENT, Me.Separator153, Me.Separator152, Me.TOG_GEN_DS_FROM_3D_EMBANKMENT, Me.TOG_DAMAGE_COST_CONTOUR_CATEGORY, Me.TOG_ADD_SUBWAY_STATION})
+        Me.RibbonTab3D.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroupMAP, Me.RibbonGroupSUR, Me.RibbonGroup113DSUP, Me.RibbonGroup11, Me.RibbonGroup3DGEN, Me.RibbonGroup32, Me.RibbonGroupPanel_EQ5, Me.Ribbon_Dynamic_PostProcess, Me.RibbonGroup33MSE, Me.RibbonGroup33STC, Me.RGB_TunnelsFS, Me.RGROUP_DRAW_AUTO2})
+        Me.RibbonGroupMAP.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLT_BUILDINGS})
+        Me.PopupMenu87.Items.AddRange(New System.Windows.Forms.Control() {Me.Separator154E, Me.TOG_DRAW_PROJECT_REGION2, Me.BTN_ImportBuildingsGoogleMap2, Me.BTN_ImportBuildingsAtCurrentLatLong2, Me.BTN_BLDG_IMPORT_FILE2, Me.BTN_RemoveEXTstruct2, Me.TOG_MOVE_PLAN2})
+        Me.RibbonGroupSUR.Controls.AddRange(New System.Windows.Forms.Control() {Me.Separator154, Me.Separator155})
+        Me.RibbonGroup113DSUP.Controls.AddRange(New System.Windows.Forms.Control() {Me.Panel22, Me.BTN_OPTIMIZE_3DFRAME2})
+        Me.RibbonGroup3DGEN.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLT_Images, Me.Panel23_3D, Me.LAB_SUP_LEV, Me.Panel12})
+        Me.PopupMenu88.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_ImgPlan2})
+        Me.RibbonGroup32.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLT_MAP, Me.SplitButton2, Me.CBX_SupportLevels, Me.BTN_TUNNEL_SETTL_3D_OPTS, Me.BTN_TunnelCostOpts, Me.BTN_DELETE_ALL_CONNECTIONS, Me.Separator139CC, Me.TOG_SHOW_3DCOST, Me.SPLT_CALC_3D, Me.SPLT_Wizard2D, Me.DRP_FEM_q, Me.DRP_FEM_sprin, Me.DRP_FE_SHOW, Me.SPLT_UTIL_DAMAGE_CLASS, Me.SPLT_UTL_DAMAGE_COST, Me.SPLT_TRANSPORTATION, Me.SPLT_PointsOfInterest, Me.SPLT_TRANSPORT_RESULTS, Me.DRP_SETTLVIEW_OPT})
+        Me.PopupMenu89.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_MAP2, Me.BTN_TunnelSettlementAllDS, Me.Separator139a, Me.TOG_DRAW_UTILITY_QUICK, Me.Separator139d, Me.TOG_SHOW_DXY_UTILITIES})
+        Me.PopupMenu90.Items.AddRange(New System.Windows.Forms.Control() {Me.ToggleButton2, Me.TOG_UTL_CONTOURS_DZ, Me.BTN_tunnelWizard})
+        Me.PopupMenu91.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_CALC_3DFRAME, Me.BTN_Calc3D_CostONLY, Me.BTN_ExamineSTRwithinDIST})
+        Me.PopupMenu92.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_SOE_Wizard, Me.BTN_BasementWiz, Me.BTN_StationWizFull, Me.Separator139SLB, Me.BTN_3D_GEN_SLABS_AT_WALLPER, Me.BTN_3D_GenAllSlabs, Me.BTN_GenBasementWalls, Me.BTN_Gen_BasementWallsALL, Me.TOG_HIDE_EXTRUDED_STRUCTURES})
+        Me.PopupMenu93.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_FEMQ_qx, Me.TOG_FEMQ_qy, Me.TOG_FEMQ_absq, Me.RBTN_Results_CPHI})
+        Me.PopupMenu94.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_FEMprin_s1, Me.TOG_FEMprin_s2, Me.TOG_FEMprin_s3, Me.RBTM_Water_UnconfinedFlow})
+        Me.PopupMenu95.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_DRAW_FE_ShowEle, Me.TOG_DRAW_FE_ShowNodes, Me.Separator139BCC, Me.TOG_RT_BC_IncludeMsoilRESX, Me.TOG_FEM_normu, Me.BTN_SuProfileList, Me.BTN_SuProfileAssign, Me.BTN_STRC_IS800_2007, Me.Separator139, Me.TOG_UTL_CONTOURS_axialStrain, Me.TOG_UTL_CONTOURS_ShearStrainV, Me.TOG_UTL_CONTOURS_ShearStrainH, Me.TOG_UTL_CONTOURS_ShearStrainCOMB, Me.BTN_DAMAGE_UTIL_ONLY, Me.TOG_UTL_CONTOURS_DAMAGESCORE})
+        Me.PopupMenu96.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_UTL_PROF_EDIT, Me.BTN_UTL_PROF_RESET, Me.BTN_UTL_PROF_ADD_NEW, Me.BTN_UTL_DMG_DEL})
+        Me.PopupMenu97.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_TransportCalc, Me.BTN_TrimSurfaceBeyondProject, Me.TOG_ADD_3DRAKER, Me.Separator156cc, Me.BTN_TrasportServiceLevels})
+        Me.PopupMenu98.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_PointOfInterestAdd, Me.BTN_PointOfInterestGENAUTO, Me.BTN_PointsOfInterestDelete, Me.BTN_RoutingOptions, Me.SeparatorTRV})
+        Me.PopupMenu99.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_TRANSPORT_None, Me.TOG_TRANSPORT_SERVICELEVEL, Me.Separator156, Me.TOG_TRANSPORT_VIEWROUTES, Me.TOG_ARCH_ALL_DS, Me.BTN_FEM_DRAWSCALE, Me.Separator157, Me.BTN_WALESEG_RECONNECT})
+        Me.PopupMenu100.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_SETTL_3D_NO_PT, Me.TOG_SETTL_3D_SHOW_DV, Me.TOG_MoveMapRef, Me.BTN_TRASPO_BASIC_CALC, Me.Separator158, Me.BTN_edit_Time_Histories})
+        Me.RibbonGroupPanel_EQ5.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_FEM_Seismic_Mode})
+        Me.PopupMenu101.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_FEM_SEISMIC_PSEUDOSTATIC, Me.BTN_FEM_SEISMIC_TIMEHISTORY})
+        Me.Ribbon_Dynamic_PostProcess.Controls.AddRange(New System.Windows.Forms.Control() {Me.CBX_dynamicTimestepView, Me.BTN_dynamicShowAnalysis, Me.BTN_FEM_THoptions, Me.Separator159E, Me.BTN_ImportUtilitiesShapeFile, Me.BTN_ImportSubwayLinesShapeFiles, Me.TOG_IgnoreHoopAction, Me.Separator159, Me.BTN_ImportSoils, Me.BTN_ExportSoilsBorings, Me.BTN_ImportBuildingsFromDxf, Me.Separator160, Me.TOG_TreatWallAsLagging, Me.TogDrawSoilReinfOnWall, Me.BTN_DriveMSE})
+        Me.RibbonGroup33MSE.Controls.AddRange(New System.Windows.Forms.Control() {Me.TXT_MSE_FS_GEO, Me.TXT_MSE_PHI_STR, Me.Separator161GR, Me.GRP_GRAV_ROT_FS, Me.DRP_MSE_Sliding, Me.DRP_MSE_BEARING, Me.DRP_CODES_CAN, Me.TXT_ViewHeight})
+        Me.PopupMenu102.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_GRV_SUP_0, Me.TOG_GRV_SUP_1, Me.TOG_GRV_SUP_2})
+        Me.PopupMenu103.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_MSE_SLIDE_0, Me.TOG_MSE_SLIDE_1, Me.Separator161MSE})
+        Me.PopupMenu104.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_MSE_BEARING_0, Me.TOG_MSE_BEARING_1, Me.TOG_GRAVITY_AVERAGE_BEARING_STRESS, Me.BTN_EXTR_STR_REGEN_WALLS, Me.TOG_Draw_PointsOfInterest, Me.RBTM_RES_D_Coulomb_DAS, Me.RBTM_RES_D_Coulomb_DAS2, Me.Separator161CC, Me.BTN_ConsequenceLevel})
+        Me.PopupMenu105.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_LC_CAN_NR24, Me.BTN_LC_CAN_NR24_28_CRANES, Me.Separator161, Me.BTN_LC_CAN_S16_9_LOW, Me.BTN_LC_CAN_S16_9_TYP, Me.BTN_LC_CAN_S16_9_HIGH, Me.Separator162})
+        Me.RibbonGroup33STC.Controls.AddRange(New System.Windows.Forms.Control() {Me.DRP_DRAW_STONE_COL, Me.SPLT_BIM})
+        Me.PopupMenu106.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_DRAW_STONE_COLUMN, Me.TOG_DRAW_STONE_COLUMN_GROUP, Me.BTN_STONEC_DEL_ALL, Me.BTN_WIZ_EMBANKMENT, Me.BTN_RailwaySpeedProf, Me.BTN_FEM_CALC_RESUME_FROM_LAST, Me.BTN_EQUATIONS_INCLUDE, Me.Separator163CD, Me.BTN_LaunchCadmapper, Me.TOG_GRAV_HIGH_FS_ROT, Me.BTN_3D_WIZ_CATERPILLAR_SOE, Me.BTN_3D_FEM_VIEW_MODEL, Me.TOG_DRAW_WALL_TO_INSERT, Me.BTN_timeDomainResults, Me.Separator163D, Me.BTN_SubwayOperationalSettings, Me.BTN_SubwayOperationalAnalyze, Me.Separator163OPP, Me.BTN_SubwayOperationalResults, Me.Separator163, Me.Separator164, Me.TOG_SOURCE_POINTS_SHOW, Me.BTN_SubwayOper_ShowNewResults, Me.BTN_SourcePointsRegen, Me.BTN_DeleteLeftWall})
+        Me.PopupMenu107.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_ExportBIMfile, Me.BTN_TrainTravelAnalysisResults, Me.Separator165CC, Me.BTN_SEGMENTAL_RING_TEMPLATES, Me.BTN_SEG_LINING_PANELS, Me.TOG_FEM_RESET_DISPLACEMENTS, Me.TOG_UseSteelForSecantShear, Me.BTN_TBM_Profiles, Me.BTN_TunnelGaskets})
+        Me.RGB_TunnelsFS.Controls.AddRange(New System.Windows.Forms.Control() {Me.TXT_TBM_ConcretePHI, Me.TXT_FS_Panel_hanging, Me.TXT_FS_GasketTunnel, Me.SPLT_SUBWAY_OPTIMIZER, Me.DRP_Tunnel2D, Me.SPLT_TUNNEL_ANALYSIS_OPTS})
+        Me.PopupMenu108.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_SUBWAY_OPT_PERFORM, Me.Separator1651, Me.BTN_SUBWAYOPT_GEN_STATIONS_FROM_ROADS, Me.TOG_FIT_START_STATION, Me.TOG_FIT_STATION_AT_POINT2, Me.TOG_FIT_END_STATION, Me.Separator1652, Me.TOG_SUBWAY_OPT_DRAW_REGION, Me.TOG_SUBWAY_SEARCH_NO_PASS_REGIONS, Me.Separator1653, Me.TOG_SUBWAYOPT_SHOW_STATIONS, Me.TOG_OPTIMIZE_TUNNEL_LINING})
+        Me.PopupMenu109.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_FEM_HideTunnelResults, Me.TOG_SHOW_TUNNEL_JOINT_STRESSES, Me.TOG_TUNNEL_JOINT_ROTATIONS, Me.BTN_TunnelDataOpts})
+        Me.PopupMenu110.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_TUNNEL_SPRINGS_DO_NOT_RUN, Me.TOG_MOVE_ROADS, Me.TOG_HideRoads, Me.BTN_ImportSubwayDXF, Me.BTN_SCODES_BS_97_ACCIDENTAL, Me.BTN_SCODES_GEN_BS_EC7, Me.BTN_SCODES_GEN_BS_EC7_DA1_AND_ACCIDENTAL, Me.TOG_DRAW_FE_MESHZONE, Me.TOG_TUNNEL_SHOW_VOLUMELOSS, Me.TOG_TUNNEL_SHOW_INFLOWS, Me.BTN_SCODES_GEN_AASHTO9TH_EXTEND, Me.BTN_SCODES_PAS8610_2016, Me.BTN_SCODES_AREAMA_2019, Me.Separator165, Me.BTN_SoilStatisticalProp, Me.Separator166, Me.TOG_ANALYSIS_STATISTICAL, Me.Separator167CC, Me.BTN_STAT_SETTINGS, Me.BTN_SCODES_ASCE7_22_LRFD, Me.Separator167, Me.Separator168FW, Me.BTN_FloodAnalysisSettings, Me.TOG_WAVE_ISFLOODING, Me.TOG_FLOW_ISFLOODING})
+        Me.RibbonTabPageFEM3D.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroupFEM3D_OPTS, Me.RibbonGroup33_FEM_VIEW, Me.RibbonGroup3D_FEMRES, Me.RibbonGroup33FEM3DSL, Me.RibbonGroup33, Me.RibbonGroup34UNDO, Me.RibbonGroup2, Me.RibbonGroupDiagrams, Me.RibbonGroup3, Me.RibbonGroup_PileSettings, Me.Group_UserGraphs, Me.RibbonGroup27, Me.RibbonGroup31, Me.RibbonGroup34W, Me.RibbonGroup4})
+        Me.RibbonGroup33_FEM_VIEW.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_VIEW_3D_FEM})
+        Me.RibbonGroup3D_FEMRES.Controls.AddRange(New System.Windows.Forms.Control() {Me.Tool_Erase3, Me.BTN_TrainSections, Me.SPLT_FEM3D_MODEL_OPT, Me.SPLT_FEM3D_STAGE_OPTS, Me.SPLT_RES_FEM3D_SOIL, Me.SPLT_RES_FEM3D_SUPPORTS, Me.SplitButton3, Me.SPLT_RES_FEM3D_WALLS, Me.SPLT_FEM3D_HIDE})
+        Me.PopupMenu111.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_FEM3D_MODEL_OPT})
+        Me.PopupMenu112.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_FEM3D_StageOpts})
+        Me.PopupMenu113.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_RESFEM_SOIL_NONE, Me.Separator168, Me.TOG_RESFEM_SOIL_Sxx, Me.TOG_RESFEM_SOIL_SYY, Me.TOG_RESFEM_SOIL_SZZ, Me.Separator169, Me.TOG_RESFEM_SOIL_txx, Me.TOG_RESFEM_SOIL_TYY, Me.TOG_RESFEM_SOIL_TYZ, Me.Separator170, Me.TOG_RESFEM_SOIL_DX, Me.TOG_RESFEM_SOIL_DYY, Me.TOG_RESFEM_SOIL_DZZ})
+        Me.PopupMenu114.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_RESFEM3_SUP_NONE, Me.Separator171, Me.TOG_RESFEM3_SUP_AXIAL, Me.Separator173, Me.TOG_RESFEM3_SUP_Qy, Me.TOG_RESFEM3_SUP_SHEAR_Qz, Me.Separator172, Me.TOG_RESFEM3_SUP_TORSION, Me.Separator174, Me.TOG_RESFEM3_SUP_Mxx, Me.TOG_RESFEM3_SUP_Myy, Me.Separator175, Me.TOG_RESFEM3_SUP_Uxx, Me.TOG_RESFEM3_SUP_DYY, Me.TOG_RESFEM3_SUP_DZZ, Me.Separator176})
+        Me.PopupMenu115.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_FEM3D_HIDE_SOIL, Me.TOG_FEM3D_HIDE_WALLS, Me.TOG_FEM3D_HideBuildings})
+        Me.RibbonGroup33FEM3DSL.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLT_3D_SURFACES, Me.SPLT_3D_SOIL})
+        Me.PopupMenu116.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_EDIT_GROUNDSURFACE, Me.BTN_SURFACE_EXC_EDIT, Me.BTN_FEM3D_WATER})
+        Me.PopupMenu117.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_FEM3D_SOIL_STRATA_EDIT, Me.Separator181, Me.TOG_RESFEM3_SUP_rx, Me.TOG_RESFEM3_SUP_ry, Me.TOG_RESFEM3_SUP_rz})
+        Me.PopupMenu118.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_RESFEM3_SHELL_NONE, Me.Separator177, Me.TOG_RESFEM3_SHELL_s11, Me.TOG_RESFEM3_SHELL_s22, Me.TOG_RESFEM3_SHELL_s12, Me.Separator178, Me.TOG_RESFEM3_SHELL_m11, Me.TOG_RESFEM3_SHELL_m22, Me.TOG_RESFEM3_SHELL_m12, Me.Separator179, Me.TOG_RESFEM3_SHELL_q1, Me.TOG_RESFEM3_SHELL_q2, Me.Separator180, Me.TOG_RESFEM3_SHELL_ux, Me.TOG_RESFEM3_SHELL_uy, Me.TOG_RESFEM3_SHELL_uz, Me.Separator182, Me.TOG_RESFEM3_SHELL_rx, Me.TOG_RESFEM3_SHELL_ry, Me.TOG_RESFEM3_SHELL_rz, Me.TOG_FEM3D_HIDE_walers, Me.TOG_FEM3D_HIDE_struts})
+        Me.RibbonGroup33.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_FEM3D_GEN_MESH, Me.SPLT_FEM3D_CALC, Me.DRP_FEM3D_Undrained, Me.SPLT_FEM3D_WAT})
+        Me.PopupMenu119.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_FEM3D_CALC, Me.BTN_FEM3D_CALC_FROM_LAST, Me.TOG_FEM3D_SHOW_DEFORMED, Me.BTN_LAGGING_ARCHING})
+        Me.PopupMenu120.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_FEM3U_DesignSection, Me.TOG_FEM3U_Drained, Me.TOG_FEM3U_UNDRAINED, Me.TOG_FEM3U_DEFAULT})
+        Me.PopupMenu121.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_FEM3D_HYD, Me.TOG_FEM3D_FLOW, Me.TOG_FEM3D_HideWaterSurfaces, Me.TOG_FEM3D_HIDE_ANCHORS3D, Me.TOG_FEM3D_HIDE_SLABS3D, Me.BTN_SCODES_AASHTO9TH_SEPARATEWIND, Me.TOG_TUNNELRES_SMOOTH, Me.BTN_FEM3D_ADD_STAGE, Me.BTN_FEM3D_DELETESTAGE, Me.BTN_FEM3D_InsertStage, Me.TOG_LimitCantileverShear, Me.BTN_LimitCantileverShear})
+        Me.RibbonGroup34UNDO.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_UNDO_DISABLE, Me.BTN_FEM3D_SUMMARY, Me.BTN_FEM_STAGEALL, Me.BTN_3D_WIZ_CATERPILLAR_SOE2, Me.TOG_SELECT_SLAB3D_TIEDOWNS, Me.BTN_ADD_TIEDOWNS_SLAB3D, Me.BTN_ADD_PILES_GROUP_SLAB3D, Me.TOG_FEMadjustWalers, Me.BTN_REFRESH_FEM3D, Me.DRP_3D_SURCHARGE, Me.DRP_Anchor3D_QUICK, Me.DRP_HK_CODES, Me.DRP_RES_WATER3D, Me.SPLT_GIF_GENERATOR, Me.DRP_FEM3D_GIF, Me.DRP_FEM3D_soilcutsection, Me.TOG_HDD_STR_INSTALL, Me.TOG_HDD_STR_OPER, Me.TOG_HDD_RES_AxialOper, Me.Separator188_A, Me.TOG_HDD_RES_Pallow, Me.Separator188, Me.DRP_DRAW_3D_ELEMENTS, Me.DRP_SCODES_CALTRANS, Me.DRP_CAP_PLAN_REACT, Me.ButtonGroupBEFStability, Me.SeparatorAnalysis, Me.ButtonGroupMeshDeltaValue, Me.DropDown1})
+        Me.PopupMenu122.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_3D_ADD_WALL_PERIMETER_SURCHARGES, Me.TOG_FEM3D_HIDE_LOADS, Me.TOG_FEM3D_HIDE_FOUNDATIONS, Me.TOG_FEM3D_HIDE_TUNNELS, Me.TOG_FEM3D_HIDE_BOLTS, Me.TOG_FEM3D_VIEWMAXSCALES, Me.TOG_DRAW_STRUT_SPLAY, Me.BTN_REMOVE_DUPLICATE_STR, Me.BTN_REGEN_WALLPERIMETER_ELEV, Me.BTN_Anchors3DIntersect, Me.Separator183cc, Me.BTN_Anchor3DIntersectionRep, Me.TOG_ANCHOR3D_SHOW_INTERSECTED, Me.TOG_ShowIntersectionCones})
+        Me.PopupMenu123.Items.AddRange(New System.Windows.Forms.Control() {Me.Separator183AAA, Me.BTN_ANCH3D_SetAngles, Me.BTN_ANCH3D_SetAngles_CurrentLevel, Me.Separator183AABB, Me.BTN_ANCH3D_TO_ROCK_ALL, Me.Separator183f, Me.BTN_DeleteAnchorsAboveWalls, Me.BTN_MoveTopAnchorRows, Me.Separator183NC, Me.BTN_3D_NODES_MERGE_DELETE})
+        Me.PopupMenu124.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_HK_2020_GFM, Me.BTN_HK_2020_PFM, Me.Separator183PB, Me.TOG_PILE_ABUT_MODE})
+        Me.PopupMenu125.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_RESFEM3_U_PressuresSteady, Me.TOG_RESFEM3_U_NoRES, Me.TOG_RESFEM3_U_Excess, Me.TOG_RESFEM3_U_Waterflow, Me.TOG_RESFEM3_U_FlowX, Me.TOG_RESFEM3_FlowY, Me.TOG_RESFEM3_U_TotalHead})
+        Me.PopupMenu126.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_GIF_EXPORT, Me.BTN_GIF_ExportMultDS})
+        Me.PopupMenu127.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_FEM3D_ExportGIF, Me.BTN_FEM3D_GIF_LAST_CLEAR})
+        Me.PopupMenu128.Items.AddRange(New System.Windows.Forms.Control() {Me.Separator183, Me.BTN_GEN_FEM3D_2D_SECTION, Me.TOG_FEM3D_Hide2Dsections, Me.Separator184, Me.BTN_FEM3D_LineViewItems, Me.TOG_FEM3D_LinesVisible, Me.Separator186, Me.TOG_FEM3D_DIS_EXTRUDE})
+        Me.PopupMenu134.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_DRAW_3D_PINPILE, Me.Separator189BB, Me.BTN_DELETE_ALL_BRACKETS, Me.BTN_BRACKETS_GEN_THIS_LEVEL, Me.BTN_BRACKETS_REGEN_ALL, Me.Separator1893, Me.BTN_SHOW_3D_SUMMARY, Me.Separator189CC, Me.BTN_COLUMNS_QUICK_GEN, Me.Separator189, Me.TOG_GEN_DECK_BEAMS})
+        Me.PopupMenu135.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_SCODES_GEN_CALTRANS_12b, Me.BTN_SCODES_GEN_CALTRANS_12_MOD_B, Me.BTN_CALTRANS_2019_8TH, Me.BTN_CALTRANS_2019_8TH_ABUTMENTS, Me.Separator190, Me.TOG_UseAxialFSgeotechForOpt, Me.TOG_FS_HYD_WalLEmbed, Me.BTN_FS_ROT_ADVANCED, Me.BTN_INCL_PASS_FITTED_FROM_OTHER_DS})
+        Me.PopupMenu137.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_CAP_PILE_R_NotVisib, Me.TOG_CAP_PILE_R_Total, Me.TOG_CAP_PILE_R_XY, Me.TOG_CAP_PILE_R_X, Me.TOG_CAP_PILE_R_Y, Me.TOG_CAP_PILE_R_LocalXY, Me.TOG_ShowPileXDirection, Me.TOG_CAP_PILE_R_Z, Me.BTN_EditStrutPressLevels3D, Me.BTN_WIZ_BREAKWATER, Me.BTN_ImportBoringsAI})
+        Me.ApplicationMenuRightPanePopupMenu1.Items.AddRange(New System.Windows.Forms.Control() {Me.ButtonSaveAs_, Me.SaveAsVersion2007_, Me.SaveAsVersion2006_})
+        Me.RibbonGroup2.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_ShowTransparent, Me.RBTN_SCODES_EDIT, Me.Panel3, Me.Panel5, Me.RBTN_Results_GlobalEnv, Me.RBTN_Results_STR, Me.RBTN_Results_WaterNet, Me.RBTN_Results_Wlineload})
+        Me.RibbonGroupDiagrams.Controls.AddRange(New System.Windows.Forms.Control() {Me.MNU_DIS_M_Gradient, Me.Separator13, Me.Separator14, Me.RBTM_CONC_ITA2000_ULT, Me.RBTM_CONC_ITA2000_ALL})
+        Me.Panel21.Controls.AddRange(New System.Windows.Forms.Control() {Me.Panel9})
+        Me.RibbonGroup3.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_RAT_COMB, Me.TOG_RAT_Moment, Me.TOG_RAT_Shear, Me.SPLT_Settlements})
+        Me.PopupMenu30.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_REP_Options, Me.BTN_REP_PrintSummary})
+        Me.PopupMenu55.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_PerformBatchTestingWithSave, Me.BTN_BatchForm, Me.TOG_Zoom1to1, Me.TOG_SLP_ANAL_BISHOP, Me.Separator67, Me.Separator68, Me.BTN_STRC_EUR_ALLOW, Me.BTN_SCODES_GEN_EUR_DA1, Me.Separator69, Me.Separator70})
+        Me.RibbonGroup_PileSettings.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_PileSettings, Me.Separator72, Me.LAB_SoilNailTestQskin, Me.ButtonGroupSlopeNailsQ, Me.Panel10})
+        Me.Group_UserGraphs.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_UserGraphs, Me.RBTM_STR_Standard_3, Me.Separator73, Me.TOG_SLP_RadiiWallBottom})
+        Me.RibbonGroup27.Controls.AddRange(New System.Windows.Forms.Control() {Me.DRP_Supports})
+        Me.PopupMenu56.Items.AddRange(New System.Windows.Forms.Control() {Me.Separator43})
+        Me.RibbonGroup31.Controls.AddRange(New System.Windows.Forms.Control() {Me.DRP_Loads, Me.DRP_SCODES_USACE, Me.SPLT_AI_CHAT, Me.SPLT_CN_LoadCombs, Me.SPLT_CALIBRATION_AI})
+        Me.PopupMenu57.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_PILERES_LOCAL_REACT, Me.Separator191, Me.Separator192})
+        Me.PopupMenu138.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_SCODE_USACE_EM1110_2_2104_TableE1, Me.BTN_SCODE_USACE_EM1110_2_2104_TableE2, Me.BTN_SCODE_USACE_EM1110_2_2104_TableE3})
+        Me.PopupMenu139.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_AI_CHAT_DO_NOT_START, Me.BTN_START_WIZ, Me.BTN_AI_GenerateProblemCases, Me.Separator193})
+        Me.PopupMenu140.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_SCODES_GEN_CN3_2, Me.BTN_SCODES_GEN_CN2_2, Me.BTN_SCODES_GEN_CN1_2, Me.BTN_SCODES_SWEDEN_EC7_1997})
+        Me.PopupMenu141.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_CalibrationAnalysis, Me.btn_getstartedWiz2, Me.BTN_ExampleVideos, Me.BTN_TrainingVideos})
+        Me.RibbonGroup34W.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_Workshops, Me.Separator194_UNSAT, Me.BTN_UnsatOptions, Me.Separator194T, Me.BTN_TransientParameters, Me.BTN_FEM_3D_Prestress, Me.BTN_REP_Print_Current, Me.BTN_REP_Print_AllDS, Me.BTN_REP_Print_DSreportALL, Me.BTN_REP_Print_DSreport, Me.BTN_REP_Print_QuickSummary, Me.BTN_REP_FullOptions, Me.Separator15, Me.RBTM_EQ_WoodManual, Me.Separator16, Me.RBTM_EQ_Mononobe, Me.Separator17, Me.Separator18, Me.Separator19, Me.RBTM_EQ_Rigid})
+        Me.RibbonGroup4.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLT_LoadComb, Me.PANEL_LoadComb, Me.CHK_UseLC, Me.CBX_LoadCombs, Me.Label3})
+        Me.PopupMenu31.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_ShowLoadCombinations, Me.Separator23, Me.BTN_GenerateLCpermutations, Me.Separator24, Me.BTN_GenerateAllDS})
+        Me.PopupMenu32.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_STRC_US_ALLOW, Me.BTN_STRC_US_LRFD, Me.BTN_STRC_EUR, Me.Separator25, Me.Separator26, Me.BTN_CodeAdvanced})
+        Me.RibbonTabPage14.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup5})
+        Me.RibbonGroup5.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_Use_Custom_FS_TBGEO, Me.TXT_Tieback_FS_Geo, Me.TOG_ShowMcap, Me.TOG_ShowVcap, Me.Separator27, Me.TOG_ConsiderServiceConc, Me.RBTN_Results_Axial, Me.RBTN_Results_iHYD, Me.BTN_STRC_ITA, Me.Separator28, Me.TOG_CodesShowIndividual, Me.TOG_RESFEM_SOIL_DTOTAL, Me.Separator185, Me.TOG_RESFEM3D_SOIL_FAILRAT, Me.TOG_RESFEM3D_SOIL_LOADANGLE, Me.TOG_RESFEM3_SHELL_COMB_S, Me.TOG_RESFEM3_SHELL_uxy, Me.TOG_FEMprin_FAILRAT, Me.TOG_FEMprin_LoadAngle, Me.Separator187, Me.SPLT_EC7_2023, Me.DRP_HYDFRAC_RES, Me.SPLT_HDD_2D})
+        Me.PopupMenu129.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_SCODES_EC7_23_CC1, Me.BTN_SCODES_EC7_23_CC2, Me.BTN_SCODES_EC7_23_CC3, Me.BTN_HEELBLOCKS, Me.TOG_FEM3D_HIDE_SOILZONES, Me.TOG_DRAW_Utility2D})
+        Me.PopupMenu130.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_HDD_RES_Pmax, Me.TOG_HDD_RES_Ufluid, Me.BTN_HDD_Calc3D, Me.Separator1888, Me.BTN_HDD_CALCULATE_3D})
+        Me.PopupMenu131.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_HDD_OPTS_2D, Me.BTN_HDD_CALC_2D, Me.TOG_HDD_RES_PullThrust, Me.BTN_UtilitySections, Me.TOG_RES_HDD_StressCheck, Me.TOG_RES_HDD_Settlement, Me.TOG_RES_HDD_Pmin})
+        Me.BTN_SOE_AI_OPTS.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup34_AI_OPTS})
+        Me.RibbonGroup34_AI_OPTS.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLIT_AI_EXC, Me.DRP_HDD_STRESS_CHECKS, Me.Transparent_HScrollBar1, Me.btnAddTieback3, Me.btnAddRaker2, Me.btnAddSlab2, Me.btnAddFixed2, Me.btnAddSpring2, Me.btnAddWalerSupport2, Me.btnAddHeelblock2, Me.btnAddStrut3, Me.btnAddStripSurcharge2, Me.btnAddSurfaceLineLoad, Me.RBTN_ShowDiagrams, Me.TOG_Clough, Me.TOG_CloughUseMod, Me.RBTM_Water_Transient, Me.RTXT_EQ_Ax, Me.RTXT_EQ_Az, Me.TOG_Settle_Calc, Me.RibbonDrop_Drive, Me.RibbonDrop_Resist, Me.RibbonDrop_AnalysisType, Me.LABEL_SOILCODE, Me.RBTN_DriveFluidPressures, Me.TXT_Tieback_FS_STR, Me.btnDrawWalerBeam2, Me.CHK_SoilNailTestQskin, Me.CHK_CalculateGEOaxial, Me.TOG_ShowGlobalAxes, Me.TOG_RES_AI_SHOW_DX_PREDICT, Me.TOG_IGNORE_SUP_ELEMENTS, Me.TOG_DrawBasementWall, Me.TOG_SupportElements, Me.TOG_GEN_AI_AllDesignSections, Me.TOG_GEN_AI_CalculateDS, Me.TOG_UsePlasticModulusSheetPiles, Me.TOG_NoWalls, Me.TOG_BIM_ExportGroundSurfaceAsSLAB, Me.SPLT_Reports})
+        Me.PopupMenu132.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_AI_SOE_CALC, Me.BTN_AI_SOE_OPTS})
+        Me.PopupMenu133.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_HDD_STR_NONE, Me.TOG_HDD_STR_MAX})
+        Me.Panel9.Controls.AddRange(New System.Windows.Forms.Control() {Me.LST_Sections})
+        Me._PanelMain.BringToFront()
+        Me.Ribbon1.ApplicationMenu = Me.ApplicationMenu1
+        Me.RDROP_DisplayResults.Popup = Me.PopupMenu25
+        Me.BTN_recentFiles.Popup = Me.RecentFilesPopup
+        Me.BTN_CustomLayers.Popup = Me.PopupMenu37
+        Me.DRP_SlopeOther.Popup = Me.PopupMenu38
+        Me.BTN_SLP_RAD_OPT.Popup = Me.PopupMenu33
+        Me.BTN_CPT.Popup = Me.PopupMenu40
+        Me.DropSave.Popup = Me.PopupMenu41
+        Me.DropOpen.Popup = Me.PopupMenu42
+        Me.SPL_AdvancedNLoptions.Popup = Me.PopupMenu43
+        Me.btnWater.Popup = Me.PopupMenu44
+        Me.DROP_CF_Table.Popup = Me.PopupMenu4
+        Me.SPLT_Trench.Popup = Me.PopupMenu45
+        Me.SplitButton1.Popup = Me.PopupMenu47
+        Me.SPLT_MSE_Options.Popup = Me.PopupMenu48
+        Me.DRP_ThrustMode.Popup = Me.PopupMenu49
+        Me.DRP_ProblemType.Popup = Me.PopupMenu51
+        Me.BTN_STR_MatChange2.Popup = Me.PopupMenu52
+        Me.SPLT_ToeFS.Popup = Me.PopupMenu53
+        Me.SPLT_Basal.Popup = Me.PopupMenu54
+        Me.editEditWall1.Popup = Me.PopupMenu58
+        Me.btnEditWall2B.Popup = Me.PopupMenu59
+        Me.RibbonDrop_SCODE.Popup = Me.PopupMenu5
+        Me.DRP_STAGES_DEL.Popup = Me.PopupMenu60
+        Me.DropDown2.Popup = Me.PopupMenu61
+        Me.SPL_CodeOptions.Popup = Me.PopupMenu62
+        Me.DRP_BEAM_LEM.Popup = Me.PopupMenu63
+        Me.SPLT_TEST_ActiveWedges.Popup = Me.PopupMenu64
+        Me.DRP_EQ_Mode_TwoWalls.Popup = Me.PopupMenu65
+        Me.SPLT_NL_Arching.Popup = Me.PopupMenu66
+        Me.SPLT_THRUST.Popup = Me.PopupMenu67
+        Me.SPLT_TIEBACK_STR_MODE.Popup = Me.PopupMenu68
+        Me.SPL_BORING_SHOW.Popup = Me.PopupMenu46
+        Me.DRP_3D_DRAW.Popup = Me.PopupMenu69
+        Me.MNU_UseRightWall.Popup = Me.PopupMenu70
+        Me.DRP_Opt3D.Popup = Me.PopupMenu71
+        Me.SPLT_CPT.Popup = Me.PopupMenu72
+        Me.SPLT_STATISTICAL_RES.Popup = Me.PopupMenu73
+        Me.DRP_FEM_Arrows.Popup = Me.PopupMenu74
+        Me.SPLT_BEARING_CAP.Popup = Me.PopupMenu75
+        Me.DRP_FE_SEC.Popup = Me.PopupMenu76
+        Me.DRP_INCL_CONTOURS.Popup = Me.PopupMenu77
+        Me.SPLT_CONNECT_SENSOR.Popup = Me.PopupMenu78
+        Me.SPLT_TOPO.Popup = Me.PopupMenu80
+        Me.SPLT_TimeLine.Popup = Me.PopupMenu81
+        Me.SPLT_SurfaceElevations.Popup = Me.PopupMenu82
+        Me.DRP_TOPO_DS_VIEW.Popup = Me.PopupMenu83
+        Me.SPLT_BuildingDamageCost.Popup = Me.PopupMenu84
+        Me.DRP_DAMAGE_COST_CONTOURS.Popup = Me.PopupMenu85
+        Me.SPLT_3D_WIZ.Popup = Me.PopupMenu86
+        Me.SPLT_BUILDINGS.Popup = Me.PopupMenu87
+        Me.SPLT_Images.Popup = Me.PopupMenu88
+        Me.SPLT_MAP.Popup = Me.PopupMenu89
+        Me.SplitButton2.Popup = Me.PopupMenu90
+        Me.SPLT_CALC_3D.Popup = Me.PopupMenu91
+        Me.SPLT_Wizard2D.Popup = Me.PopupMenu92
+        Me.DRP_FEM_q.Popup = Me.PopupMenu93
+        Me.DRP_FEM_sprin.Popup = Me.PopupMenu94
+        Me.DRP_FE_SHOW.Popup = Me.PopupMenu95
+        Me.SPLT_UTIL_DAMAGE_CLASS.Popup = Me.PopupMenu96
+        Me.SPLT_TRANSPORTATION.Popup = Me.PopupMenu97
+        Me.SPLT_PointsOfInterest.Popup = Me.PopupMenu98
+        Me.SPLT_TRANSPORT_RESULTS.Popup = Me.PopupMenu99
+        Me.DRP_SETTLVIEW_OPT.Popup = Me.PopupMenu100
+        Me.BTN_FEM_Seismic_Mode.Popup = Me.PopupMenu101
+        Me.GRP_GRAV_ROT_FS.Popup = Me.PopupMenu102
+        Me.DRP_MSE_Sliding.Popup = Me.PopupMenu103
+        Me.DRP_MSE_BEARING.Popup = Me.PopupMenu104
+        Me.DRP_CODES_CAN.Popup = Me.PopupMenu105
+        Me.DRP_DRAW_STONE_COL.Popup = Me.PopupMenu106
+        Me.SPLT_BIM.Popup = Me.PopupMenu107
+        Me.SPLT_SUBWAY_OPTIMIZER.Popup = Me.PopupMenu108
+        Me.DRP_Tunnel2D.Popup = Me.PopupMenu109
+        Me.SPLT_TUNNEL_ANALYSIS_OPTS.Popup = Me.PopupMenu110
+        Me.SPLT_FEM3D_MODEL_OPT.Popup = Me.PopupMenu111
+        Me.SPLT_FEM3D_STAGE_OPTS.Popup = Me.PopupMenu112
+        Me.SPLT_RES_FEM3D_WALLS.Popup = Me.PopupMenu113
+        Me.SPLT_FEM3D_HIDE.Popup = Me.PopupMenu115
+        Me.SPLT_3D_SURFACES.Popup = Me.PopupMenu116
+        Me.SPLT_3D_SOIL.Popup = Me.PopupMenu117
+        Me.SPLT_FEM3D_CALC.Popup = Me.PopupMenu119
+        Me.DRP_FEM3D_Undrained.Popup = Me.PopupMenu120
+        Me.SPLT_FEM3D_WAT.Popup = Me.PopupMenu121
+        Me.DRP_3D_SURCHARGE.Popup = Me.PopupMenu122
+        Me.DRP_Anchor3D_QUICK.Popup = Me.PopupMenu123
+        Me.DRP_HK_CODES.Popup = Me.PopupMenu124
+        Me.DRP_RES_WATER3D.Popup = Me.PopupMenu125
+        Me.SPLT_GIF_GENERATOR.Popup = Me.PopupMenu126
+        Me.DRP_FEM3D_GIF.Popup = Me.PopupMenu127
+        Me.DRP_FEM3D_soilcutsection.Popup = Me.PopupMenu128
+        Me.DRP_DRAW_3D_ELEMENTS.Popup = Me.PopupMenu134
+        Me.DRP_SCODES_CALTRANS.Popup = Me.PopupMenu135
+        Me.DRP_CAP_PLAN_REACT.Popup = Me.PopupMenu137
+        Me.DropDown1.Popup = Me.ApplicationMenuRightPanePopupMenu1
+        Me.RBTN_SCODES_EDIT.Popup = Me.PopupMenu30
+        Me.SPLT_Settlements.Popup = Me.PopupMenu55
+        Me.DRP_Supports.Popup = Me.PopupMenu56
+    End Sub
+
+    Private Sub InitializeComponentPart8()
+        Me.DRP_Loads.Popup = Me.PopupMenu57
+        Me.DRP_SCODES_USACE.Popup = Me.PopupMenu138
+        Me.SPLT_AI_CHAT.Popup = Me.PopupMenu139
+        Me.SPLT_CN_LoadCombs.Popup = Me.PopupMenu140
+        Me.SPLT_CALIBRATION_AI.Popup = Me.PopupMenu141
+        Me.SPLT_LoadComb.Popup = Me.PopupMenu31
+        Me.SPLT_EC7_2023.Popup = Me.PopupMenu129
+        Me.DRP_HYDFRAC_RES.Popup = Me.PopupMenu130
+        Me.SPLT_HDD_2D.Popup = Me.PopupMenu131
+        Me.SPLIT_AI_EXC.Popup = Me.PopupMenu132
+        Me.DRP_HDD_STRESS_CHECKS.Popup = Me.PopupMenu133
+    End Sub
+
+End Class
+End Namespace

@@ -1,0 +1,14 @@
+' Enumerations that callers of this type name and no file held; members as the callers use them.
+Namespace DEEPEX2014
+Partial Module MOD_ConcreteDetailSection
+    Public Enum TypeOfDetailedSection
+        Rectangle
+        I_Symm
+        RebarSection
+        Tubular
+        I
+        I_Rot
+        I_InvRot
+    End Enum
+End Module
+End Namespace

@@ -1,0 +1,35 @@
+' Enumerations that callers of this type name and no file held; members as the callers use them.
+Namespace DEEPEX2014
+Partial Module MOD_DesignSectionClass
+    Partial Class DesignSection
+        Public Enum UseWall_id
+            Left
+            Right
+        End Enum
+        Public Enum KA_KP_Equation
+            EC7_FR2
+        End Enum
+        Public Enum enumShape
+            Cylinder
+        End Enum
+        Public Enum enumShapeType
+            InclinedWall
+        End Enum
+    End Class
+End Module
+Partial Module MOD_DesignSectionClass
+    Public Enum PressureModes_BelowGrade
+        NoDrive
+    End Enum
+    Public Enum Drive_ADAPTIVE_APPARENTType
+        Calibrate_to_mval
+        Calibrate_UsingTrialAndErrror_mval
+        Calibrate_USING_mTYPE
+        Using_KatoKoRatio
+    End Enum
+    Public Enum SHAPE
+        Circular
+        Rectangular
+    End Enum
+End Module
+End Namespace

@@ -1,0 +1,11 @@
+' Enumerations that callers of this type name and no file held; members as the callers use them.
+Namespace DEEPEX2014
+Partial Module MOD_Footings
+    Public Enum PileCapReinforcementStrategy
+        UseHelicalAnchorDiameterOutsideFromWall
+        UseHelicalAnchorDiameter
+        UseFootingThickness
+        UseUserDefinedDistance
+    End Enum
+End Module
+End Namespace

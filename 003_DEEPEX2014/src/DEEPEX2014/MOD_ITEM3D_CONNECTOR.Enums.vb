@@ -1,0 +1,8 @@
+' Enumerations that callers of this type name and no file held; members as the callers use them.
+Namespace DEEPEX2014
+Partial Module MOD_ITEM3D_CONNECTOR
+    Public Enum CONNECT3D_Item_Types
+        Slab
+    End Enum
+End Module
+End Namespace

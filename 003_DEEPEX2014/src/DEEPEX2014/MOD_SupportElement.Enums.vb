@@ -1,0 +1,33 @@
+' Enumerations that callers of this type name and no file held; members as the callers use them.
+Namespace DEEPEX2014
+Partial Module MOD_SupportElement
+    Partial Class SupportElement
+        Public Enum SupportType
+            BRACING_LINE
+        End Enum
+        Public Enum SupportElementTypes
+            Pile
+        End Enum
+        Public Enum enumSupportElementType
+            HelicalPile
+        End Enum
+    End Class
+End Module
+Partial Module MOD_SupportElement
+    Public Enum enumSupportElementType
+        STEELPLATE
+        ANCHOR
+        STRUT
+    End Enum
+    Public Enum SupportElemType
+        HelicalPile
+    End Enum
+    Public Enum SElemType
+        Tieback
+        Nailing
+        Piles
+        Rockbolts
+        Struts
+    End Enum
+End Module
+End Namespace

@@ -1,0 +1,21 @@
+' Enumerations that callers of this type name and no file held; members as the callers use them.
+Namespace DEEPEX2014
+Partial Module MOD_Wales3D
+    Partial Class WaleSegment
+        Public Enum WalerConstants
+            BRACE_TO_WALE
+        End Enum
+        Public Enum EnumWalerSectionType
+            Beam
+            Pipe
+        End Enum
+    End Class
+End Module
+Partial Module MOD_Wales3D
+    Public Enum Wale3D_ConnectionType
+        WaleToWaleGap
+        Welded
+        TipToTip
+    End Enum
+End Module
+End Namespace

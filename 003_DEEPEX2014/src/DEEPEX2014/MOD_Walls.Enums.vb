@@ -1,0 +1,52 @@
+' Enumerations that callers of this type name and no file held; members as the callers use them.
+Namespace DEEPEX2014
+Partial Module MOD_Walls
+    Public Enum WallTypes
+        WALL_TYPE_SECANT_PILE
+        WALL_TYPE_SPTC
+    End Enum
+    Public Enum Muro_Method
+        MURO_GEO_JET_GROUTING_WALL
+    End Enum
+    Public Enum LaggingType
+        Timber
+        reinforcedConcrete
+        Steel
+    End Enum
+    Public Enum WallTypeEnum
+        sheetPile_NZ
+        TimberPile_US
+        sheetPile_JP_TYPE
+        sheetPile
+        NotUsed
+    End Enum
+    Public Enum eWallGeneralType
+        MONOLITHIC
+        DIAPHRAGM
+    End Enum
+End Module
+Partial Module MOD_Walls
+    Partial Class Wall
+        Public Enum WallLaggingLocation
+            BehindFlange
+            BehindWebMin
+            BehindWebMax
+            BackFlange
+            FrontFlange
+        End Enum
+        Public Enum eWallType
+            Curtain
+        End Enum
+        Public Enum wTypes
+            rectangular
+            tangentwithstrut
+            tangentwithanchor
+            soldierpile
+            sheetpile
+            secant
+            tangent
+            combinedsheet
+        End Enum
+    End Class
+End Module
+End Namespace

@@ -1,0 +1,40 @@
+' Enumerations that callers of this type name and no file held; members as the callers use them.
+Namespace DEEPEX2014
+Partial Module MODsoils
+    Public Enum SOILtype
+        CLAY
+        GRAVEL
+        SILT
+    End Enum
+    Public Enum General_SoilType
+        Undrained
+    End Enum
+    Public Enum SoilClassification
+        sands
+        CalcareousSand
+        SensitiveFine
+        Clay
+    End Enum
+    Public Enum eSoilType
+        CPGA_MATERIAL
+    End Enum
+    Public Enum enuSoilType
+        CLAY
+    End Enum
+End Module
+Partial Module MODsoils
+    Partial Class Soil
+        Public Enum SoilTypeEnum
+            Sand
+            SM
+            ML
+            CL
+            CH
+            MP
+        End Enum
+        Public Enum TSoilTypes
+            Granular
+        End Enum
+    End Class
+End Module
+End Namespace

@@ -1,0 +1,39 @@
+' Enumerations that callers of this type name and no file held; members as the callers use them.
+Namespace DEEPEX2014
+Partial Module ModMain
+    Public Enum MapProvCode
+        GMap
+    End Enum
+    Public Enum TypeInteraction
+        Steel_Strips
+        Geogrid
+        Geotextile
+    End Enum
+    Public Enum eDiaphragmSubType
+        Reinforced_Concrete
+    End Enum
+    Public Enum eUnit
+        English = 1
+    End Enum
+    Public Enum enumSoilType
+        IsCohesive_
+    End Enum
+    Public Enum enmWaterProfile
+        Custom
+    End Enum
+    Public Enum UnitSystem
+        US_FEET = 1
+        SI = 0
+    End Enum
+    Public Enum SupportType
+        BraceUnique
+    End Enum
+End Module
+Partial Module ModMain
+    Partial Structure UnitConversion
+        Public Enum UnitSystemType
+            UnitsUS = 1
+        End Enum
+    End Structure
+End Module
+End Namespace
