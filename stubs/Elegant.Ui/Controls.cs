@@ -26,8 +26,12 @@ namespace Elegant.Ui
         }
     }
 
-    public class Button : WF.Button, ButtonBase
+    public class Button : WF.Button, ButtonBase, System.ComponentModel.ISupportInitialize
     {
+        // designer code brackets its set-up with BeginInit/EndInit; there is nothing to defer here
+        void System.ComponentModel.ISupportInitialize.BeginInit() { }
+        void System.ComponentModel.ISupportInitialize.EndInit() { }
+
         public Button() { UseVisualStyleBackColor = true; }
         /// <summary>A click on the button itself (for a split button: not on its arrow).</summary>
         public event EventHandler ButtonClick;
@@ -169,8 +173,12 @@ namespace Elegant.Ui
         void ShowImage() { var img = small?.Default ?? large?.Default; if (img != null) Image = img; }
     }
 
-    public class Panel : WF.Panel, Control
+    public class Panel : WF.Panel, Control, System.ComponentModel.ISupportInitialize
     {
+        // designer code brackets its set-up with BeginInit/EndInit; there is nothing to defer here
+        void System.ComponentModel.ISupportInitialize.BeginInit() { }
+        void System.ComponentModel.ISupportInitialize.EndInit() { }
+
         public string Id { get; set; }
         public bool UseVisualThemeForBackground { get; set; }
     }
@@ -238,8 +246,12 @@ namespace Elegant.Ui
         public ControlImages SmallImages => small ?? (small = new ControlImages());
     }
 
-    public class ListBox : WF.ListBox, Control
+    public class ListBox : WF.ListBox, Control, System.ComponentModel.ISupportInitialize
     {
+        // designer code brackets its set-up with BeginInit/EndInit; there is nothing to defer here
+        void System.ComponentModel.ISupportInitialize.BeginInit() { }
+        void System.ComponentModel.ISupportInitialize.EndInit() { }
+
         public string Id { get; set; }
         public bool AutoScroll { get; set; }
         public int SelectedItemIndex { get => SelectedIndex; set => SelectedIndex = value; }
@@ -313,8 +325,12 @@ namespace Elegant.Ui
         }
     }
 
-    public class TabControl : WF.TabControl, Control
+    public class TabControl : WF.TabControl, Control, System.ComponentModel.ISupportInitialize
     {
+        // designer code brackets its set-up with BeginInit/EndInit; there is nothing to defer here
+        void System.ComponentModel.ISupportInitialize.BeginInit() { }
+        void System.ComponentModel.ISupportInitialize.EndInit() { }
+
         public string Id { get; set; }
         public WF.TabPage SelectedTabPage { get => SelectedTab; set => SelectedTab = value; }
     }

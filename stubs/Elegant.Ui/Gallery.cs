@@ -62,8 +62,12 @@ namespace Elegant.Ui
         public void AddRange(GalleryItemCategory[] items) { base.AddRange(items); Changed?.Invoke(); }
     }
 
-    public class Gallery : WF.FlowLayoutPanel, Control
+    public class Gallery : WF.FlowLayoutPanel, Control, System.ComponentModel.ISupportInitialize
     {
+        // designer code brackets its set-up with BeginInit/EndInit; there is nothing to defer here
+        void System.ComponentModel.ISupportInitialize.BeginInit() { }
+        void System.ComponentModel.ISupportInitialize.EndInit() { }
+
         GalleryItem selected;
         public Gallery()
         {

@@ -9,8 +9,12 @@ using WF = System.Windows.Forms;
 namespace Elegant.Ui
 {
     /// <summary>A popup window that opens beside its owner and holds some content.</summary>
-    public class Popup : Component
+    public class Popup : Component, System.ComponentModel.ISupportInitialize
     {
+        // designer code brackets its set-up with BeginInit/EndInit; there is nothing to defer here
+        void System.ComponentModel.ISupportInitialize.BeginInit() { }
+        void System.ComponentModel.ISupportInitialize.EndInit() { }
+
         WF.ToolStripDropDown drop;
         public Popup() { }
         public Popup(IContainer container) { container?.Add(this); }

@@ -62,7 +62,7 @@ Partial Public Class DeepMainElegant
         Dim nWall As Integer
         Try
             nWall = CHK_UseWall.SelectedIndex
-            nWall = Min(nWall, Project3D.DesignSections.Item(nDesignSection).GetNumberOfWalls)
+            nWall = Min(nWall, Project3D.DesignSections(nDesignSection).GetNumberOfWalls)
         Catch ex As Exception
             nWall = 0
         End Try

@@ -29,7 +29,7 @@ Partial Class DeepMainElegant
         Me.panelInfo = New Elegant.Ui.RibbonGroup() With {.Name = "panelInfo", .Text = "panelInfo"}
         Me.RibbonTabPage2 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage2", .Text = "RibbonTabPage2"}
         Me.RibbonTabPage5 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage5", .Text = "RibbonTabPage5"}
-        Me.formFrameSkinner = New Elegant.Ui.FormFrameSkinner() With {.Name = "formFrameSkinner", .Form = Me}
+        Me.formFrameSkinner = New Elegant.Ui.FormFrameSkinner() With {.Form = Me}
         Me.RibbonGroupPanel19 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel19", .Text = "RibbonGroupPanel19"}
         Me.RibbonGroupPanel32 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel32", .Text = "RibbonGroupPanel32"}
         Me.RibbonGroupPanel1 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel1", .Text = "RibbonGroupPanel1"}
@@ -233,7 +233,7 @@ Partial Class DeepMainElegant
         Me.TREE_ALL = New System.Windows.Forms.TreeView() With {.Name = "TREE_ALL", .Dock = System.Windows.Forms.DockStyle.Fill}
         Me.SplitContainerCenter = New System.Windows.Forms.SplitContainer() With {.Name = "SplitContainerCenter", .Dock = System.Windows.Forms.DockStyle.Fill}
         Me.TabControlDesignSection = New System.Windows.Forms.TabControl() With {.Name = "TabControlDesignSection", .Dock = System.Windows.Forms.DockStyle.Fill}
-        Me.ApplicationMenu1 = New Elegant.Ui.ApplicationMenu() With {.Name = "ApplicationMenu1"}
+        Me.ApplicationMenu1 = New Elegant.Ui.ApplicationMenu()
         Me.ButtonNew = New Elegant.Ui.Button() With {.Name = "ButtonNew", .Text = "ButtonNew"}
         Me.ButtonOpen = New Elegant.Ui.Button() With {.Name = "ButtonOpen", .Text = "ButtonOpen"}
         Me.ButtonSave = New Elegant.Ui.Button() With {.Name = "ButtonSave", .Text = "ButtonSave"}
@@ -266,56 +266,56 @@ Partial Class DeepMainElegant
         Me.CNTM_R_Del = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "CNTM_R_Del", .Text = "R Del"}
         Me.CNTM_R_Act = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "CNTM_R_Act", .Text = "R Act"}
         Me.CNTM_R_Deact = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "CNTM_R_Deact", .Text = "R Deact"}
-        Me.SaveFileDialog1 = New System.Windows.Forms.SaveFileDialog() With {.Name = "SaveFileDialog1"}
-        Me.IMGL_DrawParatie = New System.Windows.Forms.ImageList() With {.Name = "IMGL_DrawParatie"}
+        Me.SaveFileDialog1 = New System.Windows.Forms.SaveFileDialog()
+        Me.IMGL_DrawParatie = New System.Windows.Forms.ImageList()
         Me.CNTM_Sections = New System.Windows.Forms.ContextMenuStrip() With {.Name = "CNTM_Sections"}
         Me.MNU_Sections_Edit = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "MNU_Sections_Edit", .Text = "Sections Edit"}
         Me.MNU_Section_Add = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "MNU_Section_Add", .Text = "Section Add"}
         Me.MNU_Section_DEL = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "MNU_Section_DEL", .Text = "Section DEL"}
         Me.MNU_Section_VIEW = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "MNU_Section_VIEW", .Text = "Section VIEW"}
-        Me.IMGL_InfoParatie = New System.Windows.Forms.ImageList() With {.Name = "IMGL_InfoParatie"}
-        Me.ToolTip1 = New System.Windows.Forms.ToolTip() With {.Name = "ToolTip1"}
-        Me.PrintDialog1 = New System.Windows.Forms.PrintDialog() With {.Name = "PrintDialog1"}
-        Me.PrintDocument1 = New System.Drawing.Printing.PrintDocument() With {.Name = "PrintDocument1"}
-        Me.OpenFileDialog1 = New System.Windows.Forms.OpenFileDialog() With {.Name = "OpenFileDialog1"}
-        Me.SaveFileDialog2 = New System.Windows.Forms.SaveFileDialog() With {.Name = "SaveFileDialog2"}
-        Me.PopupMenu1 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu1"}
+        Me.IMGL_InfoParatie = New System.Windows.Forms.ImageList()
+        Me.ToolTip1 = New System.Windows.Forms.ToolTip()
+        Me.PrintDialog1 = New System.Windows.Forms.PrintDialog()
+        Me.PrintDocument1 = New System.Drawing.Printing.PrintDocument()
+        Me.OpenFileDialog1 = New System.Windows.Forms.OpenFileDialog()
+        Me.SaveFileDialog2 = New System.Windows.Forms.SaveFileDialog()
+        Me.PopupMenu1 = New Elegant.Ui.PopupMenu()
         Me.RBTM_EQ_Semirigid = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_Semirigid", .Text = "EQ Semirigid"}
         Me.RBTM__EQ_RichardsShi = New Elegant.Ui.Button() With {.Name = "RBTM__EQ_RichardsShi", .Text = "EQ RichardsShi"}
         Me.RBTM_EQ_WoodAuto = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_WoodAuto", .Text = "EQ WoodAuto"}
         Me.RBTM_EQ_User = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_User", .Text = "EQ User"}
-        Me.PopupMenu2 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu2"}
+        Me.PopupMenu2 = New Elegant.Ui.PopupMenu()
         Me.RBTM_EQ_PAR_Pervious = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_PAR_Pervious", .Text = "EQ PAR Pervious"}
         Me.RBTM_EQ_PAR_Impervious = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_PAR_Impervious", .Text = "EQ PAR Impervious"}
-        Me.PopupMenu3 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu3"}
+        Me.PopupMenu3 = New Elegant.Ui.PopupMenu()
         Me.RBTM_Analysis_Conventional = New Elegant.Ui.Button() With {.Name = "RBTM_Analysis_Conventional", .Text = "Analysis Conventional"}
         Me.RBTM_Analysis_Paratie = New Elegant.Ui.Button() With {.Name = "RBTM_Analysis_Paratie", .Text = "Analysis Paratie"}
-        Me.PopupMenu6 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu6"}
+        Me.PopupMenu6 = New Elegant.Ui.PopupMenu()
         Me.RBTM_Drained_Drained = New Elegant.Ui.Button() With {.Name = "RBTM_Drained_Drained", .Text = "Drained Drained"}
         Me.RBTM_Drained_Undrained = New Elegant.Ui.Button() With {.Name = "RBTM_Drained_Undrained", .Text = "Drained Undrained"}
         Me.RBTM_Drained_SelectUndrained = New Elegant.Ui.Button() With {.Name = "RBTM_Drained_SelectUndrained", .Text = "Drained SelectUndrained"}
-        Me.PopupMenu7 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu7"}
+        Me.PopupMenu7 = New Elegant.Ui.PopupMenu()
         Me.RBTM_Water_Hydrostatic = New Elegant.Ui.Button() With {.Name = "RBTM_Water_Hydrostatic", .Text = "Water Hydrostatic"}
         Me.RBTM_Water_SimpleFlow = New Elegant.Ui.Button() With {.Name = "RBTM_Water_SimpleFlow", .Text = "Water SimpleFlow"}
         Me.RBTM_Water_Flownet = New Elegant.Ui.Button() With {.Name = "RBTM_Water_Flownet", .Text = "Water Flownet"}
         Me.RBTM_Water_UserMode = New Elegant.Ui.Button() With {.Name = "RBTM_Water_UserMode", .Text = "Water UserMode"}
-        Me.PopupMenu8 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu8"}
+        Me.PopupMenu8 = New Elegant.Ui.PopupMenu()
         Me.RBTM_DR_D_No = New Elegant.Ui.Button() With {.Name = "RBTM_DR_D_No", .Text = "DR D No"}
         Me.RBTM_DR_D_Coulomb = New Elegant.Ui.Button() With {.Name = "RBTM_DR_D_Coulomb", .Text = "DR D Coulomb"}
-        Me.PopupMenu9 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu9"}
+        Me.PopupMenu9 = New Elegant.Ui.PopupMenu()
         Me.RBTM_RES_D_Ignore = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_Ignore", .Text = "RES D Ignore"}
         Me.RBTM_RES_D_Coulomb = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_Coulomb", .Text = "RES D Coulomb"}
         Me.RBTM_RES_D_Caquot = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_Caquot", .Text = "RES D Caquot"}
         Me.RBTM_RED_D_Lancellotta = New Elegant.Ui.Button() With {.Name = "RBTM_RED_D_Lancellotta", .Text = "RED D Lancellotta"}
-        Me.PopupMenu10 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu10"}
+        Me.PopupMenu10 = New Elegant.Ui.PopupMenu()
         Me.RBTM_DR_D_No2 = New Elegant.Ui.Button() With {.Name = "RBTM_DR_D_No2", .Text = "DR D No2"}
         Me.RBTM_DR_D_Coulomb2 = New Elegant.Ui.Button() With {.Name = "RBTM_DR_D_Coulomb2", .Text = "DR D Coulomb2"}
-        Me.PopupMenu11 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu11"}
+        Me.PopupMenu11 = New Elegant.Ui.PopupMenu()
         Me.RBTM_RES_D_Ignore2 = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_Ignore2", .Text = "RES D Ignore2"}
         Me.RBTM_RES_D_Columb2 = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_Columb2", .Text = "RES D Columb2"}
         Me.RBTM_RES_D_Caquot2 = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_Caquot2", .Text = "RES D Caquot2"}
         Me.RBTM_RES_D_Lancellotta2 = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_Lancellotta2", .Text = "RES D Lancellotta2"}
-        Me.PopupMenu12 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu12"}
+        Me.PopupMenu12 = New Elegant.Ui.PopupMenu()
         Me.RBTM_Drive_Ka = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_Ka", .Text = "Drive Ka"}
         Me.RBTM_Drive_Ko = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_Ko", .Text = "Drive Ko"}
         Me.RBTM_Drive_Peck = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_Peck", .Text = "Drive Peck"}
@@ -323,49 +323,49 @@ Partial Class DeepMainElegant
         Me.RBTM_Drive_FHWA = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_FHWA", .Text = "Drive FHWA"}
         Me.RBTM_Drive_TwoStep = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_TwoStep", .Text = "Drive TwoStep"}
         Me.RBTM_Drive_User = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_User", .Text = "Drive User"}
-        Me.PopupMenu13 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu13"}
+        Me.PopupMenu13 = New Elegant.Ui.PopupMenu()
         Me.RBTM_SupportMode_Normal = New Elegant.Ui.Button() With {.Name = "RBTM_SupportMode_Normal", .Text = "SupportMode Normal"}
         Me.RBTM_SupportMode_Trib = New Elegant.Ui.Button() With {.Name = "RBTM_SupportMode_Trib", .Text = "SupportMode Trib"}
-        Me.PopupMenu14 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu14"}
+        Me.PopupMenu14 = New Elegant.Ui.PopupMenu()
         Me.RBTM_CANT_Free = New Elegant.Ui.Button() With {.Name = "RBTM_CANT_Free", .Text = "CANT Free"}
         Me.RBTM_CANT_Fixed = New Elegant.Ui.Button() With {.Name = "RBTM_CANT_Fixed", .Text = "CANT Fixed"}
-        Me.PopupMenu15 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu15"}
+        Me.PopupMenu15 = New Elegant.Ui.PopupMenu()
         Me.RBTM_DR_Below_Normal = New Elegant.Ui.Button() With {.Name = "RBTM_DR_Below_Normal", .Text = "DR Below Normal"}
         Me.RBTM_DR_Below_Zero = New Elegant.Ui.Button() With {.Name = "RBTM_DR_Below_Zero", .Text = "DR Below Zero"}
         Me.RBTM_DR_Below_Ka = New Elegant.Ui.Button() With {.Name = "RBTM_DR_Below_Ka", .Text = "DR Below Ka"}
-        Me.PopupMenu16 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu16"}
+        Me.PopupMenu16 = New Elegant.Ui.PopupMenu()
         Me.RBTM_RES_Kp = New Elegant.Ui.Button() With {.Name = "RBTM_RES_Kp", .Text = "RES Kp"}
         Me.RBTM_RES_Ko = New Elegant.Ui.Button() With {.Name = "RBTM_RES_Ko", .Text = "RES Ko"}
         Me.RBTM_RES_KoMult = New Elegant.Ui.Button() With {.Name = "RBTM_RES_KoMult", .Text = "RES KoMult"}
         Me.RBTM_RES_KpDivide = New Elegant.Ui.Button() With {.Name = "RBTM_RES_KpDivide", .Text = "RES KpDivide"}
         Me.RBTM_Analysis_Both = New Elegant.Ui.Button() With {.Name = "RBTM_Analysis_Both", .Text = "Analysis Both"}
-        Me.PopupMenu17 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu17"}
+        Me.PopupMenu17 = New Elegant.Ui.PopupMenu()
         Me.RBTM_WALL1_D_No = New Elegant.Ui.Button() With {.Name = "RBTM_WALL1_D_No", .Text = "WALL1 D No"}
         Me.RBTM_WALL1_D_PerCent = New Elegant.Ui.Button() With {.Name = "RBTM_WALL1_D_PerCent", .Text = "WALL1 D PerCent"}
         Me.RBTM_WALL1_D_SetD = New Elegant.Ui.Button() With {.Name = "RBTM_WALL1_D_SetD", .Text = "WALL1 D SetD"}
-        Me.PopupMenu18 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu18"}
+        Me.PopupMenu18 = New Elegant.Ui.PopupMenu()
         Me.RBTM_WALL2_D_No = New Elegant.Ui.Button() With {.Name = "RBTM_WALL2_D_No", .Text = "WALL2 D No"}
         Me.RBTM_WALL2_D_PerCent = New Elegant.Ui.Button() With {.Name = "RBTM_WALL2_D_PerCent", .Text = "WALL2 D PerCent"}
         Me.RBTM_WALL2_D_Set = New Elegant.Ui.Button() With {.Name = "RBTM_WALL2_D_Set", .Text = "WALL2 D Set"}
-        Me.PopupMenu19 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu19"}
+        Me.PopupMenu19 = New Elegant.Ui.PopupMenu()
         Me.RBTM_Change_Add = New Elegant.Ui.Button() With {.Name = "RBTM_Change_Add", .Text = "Change Add"}
         Me.RBTM_Change_EraseStageAll = New Elegant.Ui.Button() With {.Name = "RBTM_Change_EraseStageAll", .Text = "Change EraseStageAll"}
         Me.RBTM_Change_EraseAll = New Elegant.Ui.Button() With {.Name = "RBTM_Change_EraseAll", .Text = "Change EraseAll"}
-        Me.PopupMenu20 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu20"}
+        Me.PopupMenu20 = New Elegant.Ui.PopupMenu()
         Me.RBTM_ALL_EC3_2007 = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_EC3_2007", .Text = "ALL EC3 2007"}
         Me.RBTM_ALL_ASD9 = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_ASD9", .Text = "ALL ASD9"}
         Me.RBTM_ALL_LRFD13th = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_LRFD13th", .Text = "ALL LRFD13th"}
         Me.RBTM_ALL_Italian_UNI = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_Italian_UNI", .Text = "ALL Italian UNI"}
         Me.RBTM_ALL_BS_Steel = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_BS_Steel", .Text = "ALL BS Steel"}
         Me.RBTM_ALL_Other = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_Other", .Text = "ALL Other"}
-        Me.PopupMenu21 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu21"}
+        Me.PopupMenu21 = New Elegant.Ui.PopupMenu()
         Me.RBTM_CONC_E207 = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_E207", .Text = "CONC E207"}
         Me.RBTM_CONC_ACI2008 = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_ACI2008", .Text = "CONC ACI2008"}
         Me.RBTM_CONC_EC2_1993 = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_EC2_1993", .Text = "CONC EC2 1993"}
         Me.RBTM_CONC_ACI2002 = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_ACI2002", .Text = "CONC ACI2002"}
         Me.listMeasurementUnits = New Elegant.Ui.ComboBox() With {.Name = "listMeasurementUnits"}
         Me.listLanguages = New Elegant.Ui.ComboBox() With {.Name = "listLanguages"}
-        Me.PopupMenu22 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu22"}
+        Me.PopupMenu22 = New Elegant.Ui.PopupMenu()
         Me.RBTM_Surface_Reset = New Elegant.Ui.Button() With {.Name = "RBTM_Surface_Reset", .Text = "Surface Reset"}
         Me.RBTM_Surface_LeftLevel = New Elegant.Ui.Button() With {.Name = "RBTM_Surface_LeftLevel", .Text = "Surface LeftLevel"}
         Me.RBTM_Surface_RightLevel = New Elegant.Ui.Button() With {.Name = "RBTM_Surface_RightLevel", .Text = "Surface RightLevel"}
@@ -384,7 +384,7 @@ Partial Class DeepMainElegant
         Me.RBTM_ALLother_AASHTO_ULT00 = New Elegant.Ui.Button() With {.Name = "RBTM_ALLother_AASHTO_ULT00", .Text = "ALLother AASHTO ULT00"}
         Me.Separator12 = New Elegant.Ui.Separator() With {.Name = "Separator12"}
         Me.CHK_UseWall = New System.Windows.Forms.CheckedListBox() With {.Name = "CHK_UseWall", .Location = New System.Drawing.Point(3, 29)}
-        Me.PopupMenu23 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu23"}
+        Me.PopupMenu23 = New Elegant.Ui.PopupMenu()
         Me.RTB_Base = New Elegant.Ui.Button() With {.Name = "RTB_Base", .Text = "RTB Base"}
         Me.RTB_AutoItalian = New Elegant.Ui.Button() With {.Name = "RTB_AutoItalian", .Text = "RTB AutoItalian"}
         Me.RTB_AutoCanadian = New Elegant.Ui.Button() With {.Name = "RTB_AutoCanadian", .Text = "RTB AutoCanadian"}
@@ -396,7 +396,7 @@ Partial Class DeepMainElegant
         Me.RBTN_Results_Cost = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Cost", .Text = "Results Cost"}
         Me.RBTN_Results_Time = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Time", .Text = "Results Time"}
         Me.RBTN_Results_Tables = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Tables", .Text = "Results Tables"}
-        Me.PopupMenu24 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu24"}
+        Me.PopupMenu24 = New Elegant.Ui.PopupMenu()
         Me.RBTM_STR_Standard_0 = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_0", .Text = "STR Standard 0"}
         Me.RBTM_STR_Standard_1 = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_1", .Text = "STR Standard 1"}
         Me.RBTM_STR_Standard_2 = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_2", .Text = "STR Standard 2"}
@@ -414,18 +414,18 @@ Partial Class DeepMainElegant
         Me.MNU_DIS_MOM_SHEAR = New Elegant.Ui.DropDown() With {.Name = "MNU_DIS_MOM_SHEAR", .Text = "DIS MOM SHEAR"}
         Me.MNU_DIS_PRESSURES = New Elegant.Ui.DropDown() With {.Name = "MNU_DIS_PRESSURES", .Text = "DIS PRESSURES"}
         Me.RDROP_DisplayResults = New Elegant.Ui.DropDown() With {.Name = "RDROP_DisplayResults", .Text = "RDROP DisplayResults"}
-        Me.PopupMenu25 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu25"}
-        Me.PopupMenu26 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu26"}
+        Me.PopupMenu25 = New Elegant.Ui.PopupMenu()
+        Me.PopupMenu26 = New Elegant.Ui.PopupMenu()
         Me.MNU_LegendOn = New Elegant.Ui.Button() With {.Name = "MNU_LegendOn", .Text = "LegendOn"}
         Me.MNU_LegendOff = New Elegant.Ui.Button() With {.Name = "MNU_LegendOff", .Text = "LegendOff"}
         Me.MNU_DIS_M_Lines = New Elegant.Ui.Button() With {.Name = "MNU_DIS_M_Lines", .Text = "DIS M Lines"}
         Me.MNU_DIS_M_Shade = New Elegant.Ui.Button() With {.Name = "MNU_DIS_M_Shade", .Text = "DIS M Shade"}
-        Me.PopupMenu27 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu27"}
+        Me.PopupMenu27 = New Elegant.Ui.PopupMenu()
         Me.MNU_DIS_PRESS_Lines = New Elegant.Ui.Button() With {.Name = "MNU_DIS_PRESS_Lines", .Text = "DIS PRESS Lines"}
         Me.MNU_DIS_PRESS_LinesArrows = New Elegant.Ui.Button() With {.Name = "MNU_DIS_PRESS_LinesArrows", .Text = "DIS PRESS LinesArrows"}
         Me.MNU_DIS_PRESS_Fill_Arrows = New Elegant.Ui.Button() With {.Name = "MNU_DIS_PRESS_Fill_Arrows", .Text = "DIS PRESS Fill Arrows"}
         Me.MNU_DIS_PRESS_Fill = New Elegant.Ui.Button() With {.Name = "MNU_DIS_PRESS_Fill", .Text = "DIS PRESS Fill"}
-        Me.PopupMenu28 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu28"}
+        Me.PopupMenu28 = New Elegant.Ui.PopupMenu()
         Me.MNU_DIS_LeftRight = New Elegant.Ui.Button() With {.Name = "MNU_DIS_LeftRight", .Text = "DIS LeftRight"}
         Me.MNU_DIS_Left = New Elegant.Ui.Button() With {.Name = "MNU_DIS_Left", .Text = "DIS Left"}
         Me.MNU_DIS_Right = New Elegant.Ui.Button() With {.Name = "MNU_DIS_Right", .Text = "DIS Right"}
@@ -452,7 +452,7 @@ Partial Class DeepMainElegant
         Me.Separator31 = New Elegant.Ui.Separator() With {.Name = "Separator31"}
         Me.RBTM_CONC_NTC2008 = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_NTC2008", .Text = "CONC NTC2008"}
         Me.Separator32 = New Elegant.Ui.Separator() With {.Name = "Separator32"}
-        Me.autosaveTimer = New System.Windows.Forms.Timer() With {.Name = "autosaveTimer"}
+        Me.autosaveTimer = New System.Windows.Forms.Timer()
         Me.RBTM_EQ_PAR_Auto = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_PAR_Auto", .Text = "EQ PAR Auto"}
         Me.ColumnHeader1 = New System.Windows.Forms.ColumnHeader() With {.Name = "ColumnHeader1"}
         Me.BTN_CloseProgram = New Elegant.Ui.Button() With {.Name = "BTN_CloseProgram", .Text = "CloseProgram"}
@@ -468,7 +468,7 @@ Partial Class DeepMainElegant
         Me.RGROUP_PARATIE_FS = New Elegant.Ui.RibbonGroup() With {.Name = "RGROUP_PARATIE_FS", .Text = "RGROUP PARATIE FS"}
         Me.CHK_UseParatieConventionalFS = New Elegant.Ui.CheckBox() With {.Name = "CHK_UseParatieConventionalFS", .Text = "UseParatieConventionalFS"}
         Me.BTN_recentFiles = New Elegant.Ui.DropDown() With {.Name = "BTN_recentFiles", .Text = "recentFiles"}
-        Me.RecentFilesPopup = New Elegant.Ui.ApplicationMenuRightPanePopupMenu() With {.Name = "RecentFilesPopup"}
+        Me.RecentFilesPopup = New Elegant.Ui.ApplicationMenuRightPanePopupMenu()
         Me.BTN_OpenHelpManual = New Elegant.Ui.Button() With {.Name = "BTN_OpenHelpManual", .Text = "OpenHelpManual"}
         Me.RibbonGroup14 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup14", .Text = "RibbonGroup14"}
         Me.Button2 = New Elegant.Ui.Button() With {.Name = "Button2", .Text = "Button2"}
@@ -477,7 +477,7 @@ Partial Class DeepMainElegant
         Me.CHK_UseLongTerm = New Elegant.Ui.CheckBox() With {.Name = "CHK_UseLongTerm", .Text = "UseLongTerm"}
         Me.TXT_CrackLongTerm = New Elegant.Ui.TextBox() With {.Name = "TXT_CrackLongTerm"}
         Me.TXT_CrackShortTerm = New Elegant.Ui.TextBox() With {.Name = "TXT_CrackShortTerm"}
-        Me.TimerCav = New System.Windows.Forms.Timer() With {.Name = "TimerCav"}
+        Me.TimerCav = New System.Windows.Forms.Timer()
         Me.Separator35 = New Elegant.Ui.Separator() With {.Name = "Separator35"}
         Me.TOG_OptimizeWedge = New Elegant.Ui.ToggleButton() With {.Name = "TOG_OptimizeWedge", .Text = "OptimizeWedge"}
         Me.Separator36 = New Elegant.Ui.Separator() With {.Name = "Separator36"}
@@ -502,13 +502,13 @@ Partial Class DeepMainElegant
         Me.BTN_Redesign_Options = New Elegant.Ui.Button() With {.Name = "BTN_Redesign_Options", .Text = "Redesign Options"}
         Me.BTN_WedgeOptions = New Elegant.Ui.Button() With {.Name = "BTN_WedgeOptions", .Text = "WedgeOptions"}
         Me.BTN_CustomLayers = New Elegant.Ui.SplitButton() With {.Name = "BTN_CustomLayers", .Text = "CustomLayers"}
-        Me.PopupMenu37 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu37"}
+        Me.PopupMenu37 = New Elegant.Ui.PopupMenu()
         Me.TOG_customLayers = New Elegant.Ui.ToggleButton() With {.Name = "TOG_customLayers", .Text = "customLayers"}
         Me.BTN_ResetCustomLayers = New Elegant.Ui.Button() With {.Name = "BTN_ResetCustomLayers", .Text = "ResetCustomLayers"}
         Me.TOG_DrawCustomLayerLine = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawCustomLayerLine", .Text = "DrawCustomLayerLine"}
         Me.RBTN_SlopeShowALL = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_SlopeShowALL", .Text = "SlopeShowALL"}
         Me.DRP_SlopeOther = New Elegant.Ui.DropDown() With {.Name = "DRP_SlopeOther", .Text = "SlopeOther"}
-        Me.PopupMenu38 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu38"}
+        Me.PopupMenu38 = New Elegant.Ui.PopupMenu()
         Me.TOG_SlopeArrows = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SlopeArrows", .Text = "SlopeArrows"}
         Me.TOG_SlopeShowNormal = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SlopeShowNormal", .Text = "SlopeShowNormal"}
         Me.TOG_SlopeShowWater = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SlopeShowWater", .Text = "SlopeShowWater"}
@@ -540,14 +540,14 @@ Partial Class DeepMainElegant
         Me.TOG_DrawUserSlope = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawUserSlope", .Text = "DrawUserSlope"}
         Me.TOG_SlopeDrawBlockPTS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SlopeDrawBlockPTS", .Text = "SlopeDrawBlockPTS"}
         Me.TOG_Slope_PickCenter = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Slope_PickCenter", .Text = "Slope PickCenter"}
-        Me.PopupMenu33 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu33"}
+        Me.PopupMenu33 = New Elegant.Ui.PopupMenu()
         Me.TOG_SLP_ANAL_MP = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLP_ANAL_MP", .Text = "SLP ANAL MP"}
         Me.TOG_SLP_ANAL_SPENCER = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLP_ANAL_SPENCER", .Text = "SLP ANAL SPENCER"}
         Me.TOG_StoreIntermediateSurfaces = New Elegant.Ui.ToggleButton() With {.Name = "TOG_StoreIntermediateSurfaces", .Text = "StoreIntermediateSurfaces"}
         Me.Separator41 = New Elegant.Ui.Separator() With {.Name = "Separator41"}
-        Me.PopupMenu34 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu34"}
+        Me.PopupMenu34 = New Elegant.Ui.PopupMenu()
         Me.BTN_SLP_CENTER_RECT = New Elegant.Ui.Button() With {.Name = "BTN_SLP_CENTER_RECT", .Text = "SLP CENTER RECT"}
-        Me.PopupMenu35 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu35"}
+        Me.PopupMenu35 = New Elegant.Ui.PopupMenu()
         Me.BTN_SLP_SUR_CIRCULAR = New Elegant.Ui.Button() With {.Name = "BTN_SLP_SUR_CIRCULAR", .Text = "SLP SUR CIRCULAR"}
         Me.BTN_SLP_SUR_CIRC_ACTW = New Elegant.Ui.Button() With {.Name = "BTN_SLP_SUR_CIRC_ACTW", .Text = "SLP SUR CIRC ACTW"}
         Me.BTN_SLP_SUR_CIRC_PASW = New Elegant.Ui.ToggleButton() With {.Name = "BTN_SLP_SUR_CIRC_PASW", .Text = "SLP SUR CIRC PASW"}
@@ -558,7 +558,7 @@ Partial Class DeepMainElegant
         Me.Separator44 = New Elegant.Ui.Separator() With {.Name = "Separator44"}
         Me.BTN_SLP_CENTER_RECT_REL = New Elegant.Ui.ToggleButton() With {.Name = "BTN_SLP_CENTER_RECT_REL", .Text = "SLP CENTER RECT REL"}
         Me.BTN_SLP_CENTER_PT_REL = New Elegant.Ui.Button() With {.Name = "BTN_SLP_CENTER_PT_REL", .Text = "SLP CENTER PT REL"}
-        Me.PopupMenu36 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu36"}
+        Me.PopupMenu36 = New Elegant.Ui.PopupMenu()
         Me.BTN_SLP_RAD_SINGLE = New Elegant.Ui.Button() With {.Name = "BTN_SLP_RAD_SINGLE", .Text = "SLP RAD SINGLE"}
         Me.BTN_SLP_RAD_2P = New Elegant.Ui.Button() With {.Name = "BTN_SLP_RAD_2P", .Text = "SLP RAD 2P"}
         Me.BTN_SLP_RAD_2VAL = New Elegant.Ui.Button() With {.Name = "BTN_SLP_RAD_2VAL", .Text = "SLP RAD 2VAL"}
@@ -573,12 +573,12 @@ Partial Class DeepMainElegant
         Me.Label12 = New Elegant.Ui.Label() With {.Name = "Label12", .Text = "Label12"}
         Me.Separator7 = New Elegant.Ui.Separator() With {.Name = "Separator7"}
         Me.BTN_SelectSlopeCode = New Elegant.Ui.Button() With {.Name = "BTN_SelectSlopeCode", .Text = "SelectSlopeCode"}
-        Me.PopupMenu29 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu29"}
+        Me.PopupMenu29 = New Elegant.Ui.PopupMenu()
         Me.BTN_SCODES_GEN_EUR07 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_EUR07", .Text = "SCODES GEN EUR07"}
         Me.Separator22 = New Elegant.Ui.Separator() With {.Name = "Separator22"}
         Me.BTN_SCODES_GEN_DM08 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_DM08", .Text = "SCODES GEN DM08"}
         Me.RibbonGroup21 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup21", .Text = "RibbonGroup21"}
-        Me.PopupMenu39 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu39"}
+        Me.PopupMenu39 = New Elegant.Ui.PopupMenu()
         Me.BTN_NailsIncludeShear = New Elegant.Ui.Button() With {.Name = "BTN_NailsIncludeShear", .Text = "NailsIncludeShear"}
         Me.BTN_NailsIgnoreShear = New Elegant.Ui.Button() With {.Name = "BTN_NailsIgnoreShear", .Text = "NailsIgnoreShear"}
         Me.Separator46 = New Elegant.Ui.Separator() With {.Name = "Separator46"}
@@ -597,19 +597,19 @@ Partial Class DeepMainElegant
         Me.RibbonGroup22 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup22", .Text = "RibbonGroup22"}
         Me.BTN_ImportDXF = New Elegant.Ui.SplitButton() With {.Name = "BTN_ImportDXF", .Text = "ImportDXF"}
         Me.BTN_CPT = New Elegant.Ui.SplitButton() With {.Name = "BTN_CPT", .Text = "CPT"}
-        Me.PopupMenu40 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu40"}
+        Me.PopupMenu40 = New Elegant.Ui.PopupMenu()
         Me.BTN_ImportGeologismiki = New Elegant.Ui.Button() With {.Name = "BTN_ImportGeologismiki", .Text = "ImportGeologismiki"}
         Me.BTN_ExtractCPTtoBorings = New Elegant.Ui.Button() With {.Name = "BTN_ExtractCPTtoBorings", .Text = "ExtractCPTtoBorings"}
         Me.Button4 = New Elegant.Ui.Button() With {.Name = "Button4", .Text = "Button4"}
         Me.RibbonGroup23 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup23", .Text = "RibbonGroup23"}
         Me.DropSave = New Elegant.Ui.DropDown() With {.Name = "DropSave", .Text = "DropSave"}
-        Me.PopupMenu41 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu41"}
+        Me.PopupMenu41 = New Elegant.Ui.PopupMenu()
         Me.DropOpen = New Elegant.Ui.DropDown() With {.Name = "DropOpen", .Text = "DropOpen"}
-        Me.PopupMenu42 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu42"}
+        Me.PopupMenu42 = New Elegant.Ui.PopupMenu()
         Me.BTN_Save2 = New Elegant.Ui.Button() With {.Name = "BTN_Save2", .Text = "Save2"}
         Me.BTN_Open2 = New Elegant.Ui.Button() With {.Name = "BTN_Open2", .Text = "Open2"}
         Me.SPL_AdvancedNLoptions = New Elegant.Ui.SplitButton() With {.Name = "SPL_AdvancedNLoptions", .Text = "SPL AdvancedNLoptions"}
-        Me.PopupMenu43 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu43"}
+        Me.PopupMenu43 = New Elegant.Ui.PopupMenu()
         Me.TOG_AdjustKoWithFR = New Elegant.Ui.ToggleButton() With {.Name = "TOG_AdjustKoWithFR", .Text = "AdjustKoWithFR"}
         Me.TOG_UseActualKaKPinParatie = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UseActualKaKPinParatie", .Text = "UseActualKaKPinParatie"}
         Me.Separator51 = New Elegant.Ui.Separator() With {.Name = "Separator51"}
@@ -618,7 +618,7 @@ Partial Class DeepMainElegant
         Me.BTN_SlopeCalculate = New Elegant.Ui.Button() With {.Name = "BTN_SlopeCalculate", .Text = "SlopeCalculate"}
         Me.Separator52 = New Elegant.Ui.Separator() With {.Name = "Separator52"}
         Me.btnWater = New Elegant.Ui.SplitButton() With {.Name = "btnWater", .Text = "Water"}
-        Me.PopupMenu44 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu44"}
+        Me.PopupMenu44 = New Elegant.Ui.PopupMenu()
         Me.TOG_DrawGWT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawGWT", .Text = "DrawGWT"}
         Me.TOG_DrawPorePressureLine = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawPorePressureLine", .Text = "DrawPorePressureLine"}
         Me.Separator53 = New Elegant.Ui.Separator() With {.Name = "Separator53"}
@@ -631,7 +631,7 @@ Partial Class DeepMainElegant
         Me.Separator56 = New Elegant.Ui.Separator() With {.Name = "Separator56"}
         Me.TOG_FR_OnClays2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FR_OnClays2", .Text = "FR OnClays2"}
         Me.DROP_CF_Table = New Elegant.Ui.DropDown() With {.Name = "DROP_CF_Table", .Text = "DROP CF Table"}
-        Me.PopupMenu4 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu4"}
+        Me.PopupMenu4 = New Elegant.Ui.PopupMenu()
         Me.TOG_CF_TAB_0 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CF_TAB_0", .Text = "CF TAB 0"}
         Me.TOG_CF_TAB_1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CF_TAB_1", .Text = "CF TAB 1"}
         Me.TOG_CF_TAB_2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CF_TAB_2", .Text = "CF TAB 2"}
@@ -669,7 +669,7 @@ Partial Class DeepMainElegant
         Me.RibbonGroup24 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup24", .Text = "RibbonGroup24"}
         Me.SPLT_Trench = New Elegant.Ui.SplitButton() With {.Name = "SPLT_Trench", .Text = "Trench"}
         Me.BTN_AnalyzeTrench = New Elegant.Ui.Button() With {.Name = "BTN_AnalyzeTrench", .Text = "AnalyzeTrench"}
-        Me.PopupMenu45 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu45"}
+        Me.PopupMenu45 = New Elegant.Ui.PopupMenu()
         Me.BTN_TrenchResults = New Elegant.Ui.Button() With {.Name = "BTN_TrenchResults", .Text = "TrenchResults"}
         Me.BTN_Trench_TableResults = New Elegant.Ui.Button() With {.Name = "BTN_Trench_TableResults", .Text = "Trench TableResults"}
         Me.BTN_SaveAsVersion2011_1 = New Elegant.Ui.Button() With {.Name = "BTN_SaveAsVersion2011_1", .Text = "SaveAsVersion2011 1"}
@@ -679,13 +679,13 @@ Partial Class DeepMainElegant
         Me.TOG_Draw_SoilReinforcement = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Draw_SoilReinforcement", .Text = "Draw SoilReinforcement"}
         Me.TOG_DrawSoilReinforcementGroup = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawSoilReinforcementGroup", .Text = "DrawSoilReinforcementGroup"}
         Me.btnDrawSoilNailFace = New Elegant.Ui.ToggleButton() With {.Name = "btnDrawSoilNailFace", .Text = "DrawSoilNailFace"}
-        Me.PopupMenu47 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu47"}
+        Me.PopupMenu47 = New Elegant.Ui.PopupMenu()
         Me.BTN_SoilR_PositionOnSurface = New Elegant.Ui.Button() With {.Name = "BTN_SoilR_PositionOnSurface", .Text = "SoilR PositionOnSurface"}
         Me.BTN_SoilR_EraseAll = New Elegant.Ui.Button() With {.Name = "BTN_SoilR_EraseAll", .Text = "SoilR EraseAll"}
         Me.RibbonGroupMSE = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupMSE", .Text = "MSE"}
         Me.Tog_AddMSE = New Elegant.Ui.ToggleButton() With {.Name = "Tog_AddMSE", .Text = "AddMSE"}
         Me.SPLT_MSE_Options = New Elegant.Ui.SplitButton() With {.Name = "SPLT_MSE_Options", .Text = "MSE Options"}
-        Me.PopupMenu48 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu48"}
+        Me.PopupMenu48 = New Elegant.Ui.PopupMenu()
         Me.BTN_EraseMSEwalls = New Elegant.Ui.Button() With {.Name = "BTN_EraseMSEwalls", .Text = "EraseMSEwalls"}
         Me.BTN_Tutorials = New Elegant.Ui.Button() With {.Name = "BTN_Tutorials", .Text = "Tutorials"}
         Me.GRB_BatchOptions = New Elegant.Ui.RibbonGroup() With {.Name = "GRB_BatchOptions", .Text = "BatchOptions"}
@@ -697,11 +697,11 @@ Partial Class DeepMainElegant
         Me.btnToolBackfill2 = New Elegant.Ui.ToggleButton() With {.Name = "btnToolBackfill2", .Text = "ToolBackfill2"}
         Me.Separator45 = New Elegant.Ui.Separator() With {.Name = "Separator45"}
         Me.DRP_ThrustMode = New Elegant.Ui.DropDown() With {.Name = "DRP_ThrustMode", .Text = "ThrustMode"}
-        Me.PopupMenu49 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu49"}
+        Me.PopupMenu49 = New Elegant.Ui.PopupMenu()
         Me.BTN_ThrustAuto = New Elegant.Ui.Button() With {.Name = "BTN_ThrustAuto", .Text = "ThrustAuto"}
         Me.BTN_Thrust_Man0 = New Elegant.Ui.Button() With {.Name = "BTN_Thrust_Man0", .Text = "Thrust Man0"}
         Me.BTN_Thrust_Man1 = New Elegant.Ui.Button() With {.Name = "BTN_Thrust_Man1", .Text = "Thrust Man1"}
-        Me.PopupMenu50 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu50"}
+        Me.PopupMenu50 = New Elegant.Ui.PopupMenu()
         Me.btnMaterialConcrete = New Elegant.Ui.Button() With {.Name = "btnMaterialConcrete", .Text = "MaterialConcrete"}
         Me.btnReinforcementSteel = New Elegant.Ui.Button() With {.Name = "btnReinforcementSteel", .Text = "ReinforcementSteel"}
         Me.btnSteel = New Elegant.Ui.Button() With {.Name = "btnSteel", .Text = "Steel"}
@@ -709,7 +709,7 @@ Partial Class DeepMainElegant
         Me.btnMaterialUser = New Elegant.Ui.Button() With {.Name = "btnMaterialUser", .Text = "MaterialUser"}
         Me.btnMaterialTimber = New Elegant.Ui.Button() With {.Name = "btnMaterialTimber", .Text = "MaterialTimber"}
         Me.DRP_ProblemType = New Elegant.Ui.DropDown() With {.Name = "DRP_ProblemType", .Text = "ProblemType"}
-        Me.PopupMenu51 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu51"}
+        Me.PopupMenu51 = New Elegant.Ui.PopupMenu()
         Me.TOG_ProblemType_Auto = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ProblemType_Auto", .Text = "ProblemType Auto"}
         Me.TOG_ProblemType_0 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ProblemType_0", .Text = "ProblemType 0"}
         Me.TOG_ProblemType_1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ProblemType_1", .Text = "ProblemType 1"}
@@ -718,12 +718,12 @@ Partial Class DeepMainElegant
         Me.BTN_LinkDS = New Elegant.Ui.Button() With {.Name = "BTN_LinkDS", .Text = "LinkDS"}
         Me.TOG_ProblemType_2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ProblemType_2", .Text = "ProblemType 2"}
         Me.BTN_STR_MatChange2 = New Elegant.Ui.SplitButton() With {.Name = "BTN_STR_MatChange2", .Text = "STR MatChange2"}
-        Me.PopupMenu52 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu52"}
+        Me.PopupMenu52 = New Elegant.Ui.PopupMenu()
         Me.BTN_Edit_STRmatChanges = New Elegant.Ui.Button() With {.Name = "BTN_Edit_STRmatChanges", .Text = "Edit STRmatChanges"}
         Me.BTN_STRmatChange_Erase = New Elegant.Ui.Button() With {.Name = "BTN_STRmatChange_Erase", .Text = "STRmatChange Erase"}
         Me.BTN_STRmatChange_EraseAll = New Elegant.Ui.Button() With {.Name = "BTN_STRmatChange_EraseAll", .Text = "STRmatChange EraseAll"}
         Me.SPLT_ToeFS = New Elegant.Ui.SplitButton() With {.Name = "SPLT_ToeFS", .Text = "ToeFS"}
-        Me.PopupMenu53 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu53"}
+        Me.PopupMenu53 = New Elegant.Ui.PopupMenu()
         Me.TOG_ToeFS_passive = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ToeFS_passive", .Text = "ToeFS passive"}
         Me.TOG_ToeFS_Rotation = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ToeFS_Rotation", .Text = "ToeFS Rotation"}
     End Sub
@@ -731,7 +731,7 @@ Partial Class DeepMainElegant
     Private Sub InitializeComponentPart3()
         Me.TOG_ToeFS_Length = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ToeFS_Length", .Text = "ToeFS Length"}
         Me.SPLT_Basal = New Elegant.Ui.SplitButton() With {.Name = "SPLT_Basal", .Text = "Basal"}
-        Me.PopupMenu54 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu54"}
+        Me.PopupMenu54 = New Elegant.Ui.PopupMenu()
         Me.TOG_BasalFS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_BasalFS", .Text = "BasalFS"}
         Me.btnAddWallSurcharge2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddWallSurcharge2", .Text = "AddWallSurcharge2"}
         Me.btnAddWallLineLoad2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddWallLineLoad2", .Text = "AddWallLineLoad2"}
@@ -755,7 +755,7 @@ Partial Class DeepMainElegant
         Me.Tool_Excavate2 = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Excavate2", .Text = "Excavate2"}
         Me.Tool_Backfill2 = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Backfill2", .Text = "Backfill2"}
         Me.ButtonGroup9 = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroup9"}
-        Me.CNTM_WallOptions = New Elegant.Ui.ContextMenu() With {.Name = "CNTM_WallOptions"}
+        Me.CNTM_WallOptions = New Elegant.Ui.ContextMenu()
         Me.btn_Draw_Wall_Element_Left = New Elegant.Ui.Button() With {.Name = "btn_Draw_Wall_Element_Left", .Text = "Draw Wall Element Left"}
         Me.btn_Draw_Wall_Element_Right = New Elegant.Ui.Button() With {.Name = "btn_Draw_Wall_Element_Right", .Text = "Draw Wall Element Right"}
         Me.GRB_Locale = New System.Windows.Forms.GroupBox() With {.Name = "GRB_Locale", .Text = "Locale", .Location = New System.Drawing.Point(3, 3)}
@@ -765,10 +765,10 @@ Partial Class DeepMainElegant
         Me.SeparatorLoadAdvanced = New Elegant.Ui.Separator() With {.Name = "SeparatorLoadAdvanced"}
         Me.RBTN_ElasticLoadOoptions2 = New Elegant.Ui.Button() With {.Name = "RBTN_ElasticLoadOoptions2", .Text = "ElasticLoadOoptions2"}
         Me.editEditWall1 = New Elegant.Ui.SplitButton() With {.Name = "editEditWall1", .Text = "editEditWall1"}
-        Me.PopupMenu58 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu58"}
+        Me.PopupMenu58 = New Elegant.Ui.PopupMenu()
         Me.TOG_AddLeftWallBeam = New Elegant.Ui.ToggleButton() With {.Name = "TOG_AddLeftWallBeam", .Text = "AddLeftWallBeam"}
         Me.btnEditWall2B = New Elegant.Ui.SplitButton() With {.Name = "btnEditWall2B", .Text = "EditWall2B"}
-        Me.PopupMenu59 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu59"}
+        Me.PopupMenu59 = New Elegant.Ui.PopupMenu()
         Me.TOG_AddRightWallbeam = New Elegant.Ui.ToggleButton() With {.Name = "TOG_AddRightWallbeam", .Text = "AddRightWallbeam"}
         Me.Separator1 = New Elegant.Ui.Separator() With {.Name = "Separator1"}
         Me.BTN_EditLoadCombs = New Elegant.Ui.Button() With {.Name = "BTN_EditLoadCombs", .Text = "EditLoadCombs"}
@@ -778,7 +778,7 @@ Partial Class DeepMainElegant
         Me.Separator78 = New Elegant.Ui.Separator() With {.Name = "Separator78"}
         Me.RDROP_AutoTB = New Elegant.Ui.DropDown() With {.Name = "RDROP_AutoTB", .Text = "RDROP AutoTB"}
         Me.RibbonDrop_SCODE = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_SCODE", .Text = "SCODE"}
-        Me.PopupMenu5 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu5"}
+        Me.PopupMenu5 = New Elegant.Ui.PopupMenu()
         Me.RBTM_SCODE_None = New Elegant.Ui.Button() With {.Name = "RBTM_SCODE_None", .Text = "SCODE None"}
         Me.Separator9 = New Elegant.Ui.Separator() With {.Name = "Separator9"}
         Me.BTN_SelectSoilCode = New Elegant.Ui.Button() With {.Name = "BTN_SelectSoilCode", .Text = "SelectSoilCode"}
@@ -803,7 +803,7 @@ Partial Class DeepMainElegant
         Me.BTN_SaveAsVersion2012 = New Elegant.Ui.Button() With {.Name = "BTN_SaveAsVersion2012", .Text = "SaveAsVersion2012"}
         Me.BTN_StageCalculations = New Elegant.Ui.Button() With {.Name = "BTN_StageCalculations", .Text = "StageCalculations"}
         Me.DRP_STAGES_DEL = New Elegant.Ui.DropDown() With {.Name = "DRP_STAGES_DEL", .Text = "STAGES DEL"}
-        Me.PopupMenu60 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu60"}
+        Me.PopupMenu60 = New Elegant.Ui.PopupMenu()
         Me.BTN_Stage_Delete = New Elegant.Ui.Button() With {.Name = "BTN_Stage_Delete", .Text = "Stage Delete"}
         Me.BTN_Stage_Insert = New Elegant.Ui.Button() With {.Name = "BTN_Stage_Insert", .Text = "Stage Insert"}
         Me.BTN_Stage_Copy = New Elegant.Ui.Button() With {.Name = "BTN_Stage_Copy", .Text = "Stage Copy"}
@@ -812,7 +812,7 @@ Partial Class DeepMainElegant
         Me.BTN_SoilChangeCommands = New Elegant.Ui.Button() With {.Name = "BTN_SoilChangeCommands", .Text = "SoilChangeCommands"}
         Me.Separator80 = New Elegant.Ui.Separator() With {.Name = "Separator80"}
         Me.DropDown2 = New Elegant.Ui.DropDown() With {.Name = "DropDown2", .Text = "DropDown2"}
-        Me.PopupMenu61 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu61"}
+        Me.PopupMenu61 = New Elegant.Ui.PopupMenu()
         Me.Separator83 = New Elegant.Ui.Separator() With {.Name = "Separator83"}
         Me.BTN_EditWall2 = New Elegant.Ui.Button() With {.Name = "BTN_EditWall2", .Text = "EditWall2"}
         Me.Separator82 = New Elegant.Ui.Separator() With {.Name = "Separator82"}
@@ -835,7 +835,7 @@ Partial Class DeepMainElegant
         Me.BTN_Refresh3Dsupports = New Elegant.Ui.Button() With {.Name = "BTN_Refresh3Dsupports", .Text = "Refresh3Dsupports"}
         Me.TOG_ADD_3DANCHOR = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ADD_3DANCHOR", .Text = "ADD 3DANCHOR"}
         Me.SPL_CodeOptions = New Elegant.Ui.SplitButton() With {.Name = "SPL_CodeOptions", .Text = "SPL CodeOptions"}
-        Me.PopupMenu62 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu62"}
+        Me.PopupMenu62 = New Elegant.Ui.PopupMenu()
         Me.TOG_BlackWhite3D = New Elegant.Ui.ToggleButton() With {.Name = "TOG_BlackWhite3D", .Text = "BlackWhite3D"}
         Me.BTN_3DExplode = New Elegant.Ui.Button() With {.Name = "BTN_3DExplode", .Text = "3DExplode"}
         Me.BTN_StartSettings = New Elegant.Ui.Button() With {.Name = "BTN_StartSettings", .Text = "StartSettings"}
@@ -848,7 +848,7 @@ Partial Class DeepMainElegant
         Me.Separator38 = New Elegant.Ui.Separator() With {.Name = "Separator38"}
         Me.RibbonDrop_DR_BelowSub = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_DR_BelowSub", .Text = "DR BelowSub"}
         Me.DRP_BEAM_LEM = New Elegant.Ui.DropDown() With {.Name = "DRP_BEAM_LEM", .Text = "BEAM LEM"}
-        Me.PopupMenu63 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu63"}
+        Me.PopupMenu63 = New Elegant.Ui.PopupMenu()
         Me.Separator85 = New Elegant.Ui.Separator() With {.Name = "Separator85"}
         Me.BTN_LEM_Blum = New Elegant.Ui.Button() With {.Name = "BTN_LEM_Blum", .Text = "LEM Blum"}
         Me.BTN_LEM_FHWA = New Elegant.Ui.Button() With {.Name = "BTN_LEM_FHWA", .Text = "LEM FHWA"}
@@ -878,7 +878,7 @@ Partial Class DeepMainElegant
         Me.Separator94 = New Elegant.Ui.Separator() With {.Name = "Separator94"}
         Me.BTN_CALTRANS_SETTINGS = New Elegant.Ui.Button() With {.Name = "BTN_CALTRANS_SETTINGS", .Text = "CALTRANS SETTINGS"}
         Me.SPLT_TEST_ActiveWedges = New Elegant.Ui.SplitButton() With {.Name = "SPLT_TEST_ActiveWedges", .Text = "TEST ActiveWedges"}
-        Me.PopupMenu64 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu64"}
+        Me.PopupMenu64 = New Elegant.Ui.PopupMenu()
         Me.BTN_ActiveSearch2 = New Elegant.Ui.Button() With {.Name = "BTN_ActiveSearch2", .Text = "ActiveSearch2"}
         Me.BTN_Test_AutoSearchPressures = New Elegant.Ui.Button() With {.Name = "BTN_Test_AutoSearchPressures", .Text = "Test AutoSearchPressures"}
         Me.BTN_AutoThrustOptions = New Elegant.Ui.Button() With {.Name = "BTN_AutoThrustOptions", .Text = "AutoThrustOptions"}
@@ -888,12 +888,12 @@ Partial Class DeepMainElegant
         Me.MNU_AddNewLinkedSectionToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "MNU_AddNewLinkedSectionToolStripMenuItem", .Text = "AddNewLinkedSection"}
         Me.BTN_DXF = New Elegant.Ui.Button() With {.Name = "BTN_DXF", .Text = "DXF"}
         Me.DRP_EQ_Mode_TwoWalls = New Elegant.Ui.DropDown() With {.Name = "DRP_EQ_Mode_TwoWalls", .Text = "EQ Mode TwoWalls"}
-        Me.PopupMenu65 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu65"}
+        Me.PopupMenu65 = New Elegant.Ui.PopupMenu()
         Me.TOG_EQ_2_AUTO = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EQ_2_AUTO", .Text = "EQ 2 AUTO"}
         Me.TOG_EQ_2_LEFT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EQ_2_LEFT", .Text = "EQ 2 LEFT"}
         Me.TOG_EQ_2RIGHT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EQ_2RIGHT", .Text = "EQ 2RIGHT"}
         Me.SPLT_NL_Arching = New Elegant.Ui.SplitButton() With {.Name = "SPLT_NL_Arching", .Text = "NL Arching"}
-        Me.PopupMenu66 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu66"}
+        Me.PopupMenu66 = New Elegant.Ui.PopupMenu()
         Me.TOG_NL_ARCH_YES = New Elegant.Ui.ToggleButton() With {.Name = "TOG_NL_ARCH_YES", .Text = "NL ARCH YES"}
         Me.TOG_NL_ARCH_NO = New Elegant.Ui.ToggleButton() With {.Name = "TOG_NL_ARCH_NO", .Text = "NL ARCH NO"}
         Me.Separator95 = New Elegant.Ui.Separator() With {.Name = "Separator95"}
@@ -909,7 +909,7 @@ Partial Class DeepMainElegant
         Me.Separator97 = New Elegant.Ui.Separator() With {.Name = "Separator97"}
         Me.TOG_UseRowesMethod = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UseRowesMethod", .Text = "UseRowesMethod"}
         Me.SPLT_THRUST = New Elegant.Ui.SplitButton() With {.Name = "SPLT_THRUST", .Text = "THRUST"}
-        Me.PopupMenu67 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu67"}
+        Me.PopupMenu67 = New Elegant.Ui.PopupMenu()
         Me.TOG_THRUST_AUTO = New Elegant.Ui.ToggleButton() With {.Name = "TOG_THRUST_AUTO", .Text = "THRUST AUTO"}
         Me.TOG_THRUST_MANUAL = New Elegant.Ui.ToggleButton() With {.Name = "TOG_THRUST_MANUAL", .Text = "THRUST MANUAL"}
         Me.TOG_THRUST_USER = New Elegant.Ui.ToggleButton() With {.Name = "TOG_THRUST_USER", .Text = "THRUST USER"}
@@ -950,7 +950,7 @@ Partial Class DeepMainElegant
         Me.BTN_SLP_CENTER_PT_LOW_SUPPORT = New Elegant.Ui.Button() With {.Name = "BTN_SLP_CENTER_PT_LOW_SUPPORT", .Text = "SLP CENTER PT LOW SUPPORT"}
         Me.BTN_SLP_CENTER_PT_LOW_SUPPORT_R = New Elegant.Ui.Button() With {.Name = "BTN_SLP_CENTER_PT_LOW_SUPPORT_R", .Text = "SLP CENTER PT LOW SUPPORT R"}
         Me.SPLT_TIEBACK_STR_MODE = New Elegant.Ui.SplitButton() With {.Name = "SPLT_TIEBACK_STR_MODE", .Text = "TIEBACK STR MODE"}
-        Me.PopupMenu68 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu68"}
+        Me.PopupMenu68 = New Elegant.Ui.PopupMenu()
         Me.TOG_TB_STR_DEFAULT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TB_STR_DEFAULT", .Text = "TB STR DEFAULT"}
         Me.TOG_TB_STR_Custom = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TB_STR_Custom", .Text = "TB STR Custom"}
         Me.TOG_TB_STR_CODE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TB_STR_CODE", .Text = "TB STR CODE"}
@@ -967,7 +967,7 @@ Partial Class DeepMainElegant
         Me.TXT_Speech = New System.Windows.Forms.TextBox() With {.Name = "TXT_Speech", .Location = New System.Drawing.Point(3, 3)}
         Me.BTN_Drive_GermanEAB = New Elegant.Ui.Button() With {.Name = "BTN_Drive_GermanEAB", .Text = "Drive GermanEAB"}
         Me.SPL_BORING_SHOW = New Elegant.Ui.SplitButton() With {.Name = "SPL_BORING_SHOW", .Text = "SPL BORING SHOW"}
-        Me.PopupMenu46 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu46"}
+        Me.PopupMenu46 = New Elegant.Ui.PopupMenu()
         Me.BTN_BOR_EXACT = New Elegant.Ui.Button() With {.Name = "BTN_BOR_EXACT", .Text = "BOR EXACT"}
         Me.BTN_BOR_SIDE = New Elegant.Ui.Button() With {.Name = "BTN_BOR_SIDE", .Text = "BOR SIDE"}
         Me.BTN_BOR_SIDE_TABLE = New Elegant.Ui.Button() With {.Name = "BTN_BOR_SIDE_TABLE", .Text = "BOR SIDE TABLE"}
@@ -978,7 +978,7 @@ Partial Class DeepMainElegant
         Me.Panel15 = New Elegant.Ui.Panel() With {.Name = "Panel15"}
         Me.Panel16 = New Elegant.Ui.Panel() With {.Name = "Panel16"}
         Me.Panel17 = New Elegant.Ui.Panel() With {.Name = "Panel17"}
-        Me.RibbonContextualTabGroup1 = New Elegant.Ui.RibbonContextualTabGroup() With {.Name = "RibbonContextualTabGroup1"}
+        Me.RibbonContextualTabGroup1 = New Elegant.Ui.RibbonContextualTabGroup()
         Me.RibbonGroupFEM = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupFEM", .Text = "FEM"}
         Me.TOG_FEM_Uwater = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_Uwater", .Text = "FEM Uwater"}
         Me.TOG_FEM_WaterH = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_WaterH", .Text = "FEM WaterH"}
@@ -1023,7 +1023,7 @@ Partial Class DeepMainElegant
         Me.TOG_EQ_MO_TO_ROCK = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EQ_MO_TO_ROCK", .Text = "EQ MO TO ROCK"}
         Me.BTN_MinDrivingPressures = New Elegant.Ui.Button() With {.Name = "BTN_MinDrivingPressures", .Text = "MinDrivingPressures"}
         Me.DRP_3D_DRAW = New Elegant.Ui.DropDown() With {.Name = "DRP_3D_DRAW", .Text = "3D DRAW"}
-        Me.PopupMenu69 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu69"}
+        Me.PopupMenu69 = New Elegant.Ui.PopupMenu()
         Me.TOG_DRAW_3D_WALESTRUTCONFIG = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_3D_WALESTRUTCONFIG", .Text = "DRAW 3D WALESTRUTCONFIG"}
         Me.TOG_DRAW_3D_PERIMETER = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_3D_PERIMETER", .Text = "DRAW 3D PERIMETER"}
         Me.TOG_3D_SNAP = New Elegant.Ui.ToggleButton() With {.Name = "TOG_3D_SNAP", .Text = "3D SNAP"}
@@ -1032,7 +1032,7 @@ Partial Class DeepMainElegant
         Me.Separator110 = New Elegant.Ui.Separator() With {.Name = "Separator110"}
         Me.BTN_LEM_WMATA = New Elegant.Ui.Button() With {.Name = "BTN_LEM_WMATA", .Text = "LEM WMATA"}
         Me.MNU_UseRightWall = New Elegant.Ui.SplitButton() With {.Name = "MNU_UseRightWall", .Text = "UseRightWall"}
-        Me.PopupMenu70 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu70"}
+        Me.PopupMenu70 = New Elegant.Ui.PopupMenu()
         Me.BTN_ADD_WALLRIGHT = New Elegant.Ui.Button() With {.Name = "BTN_ADD_WALLRIGHT", .Text = "ADD WALLRIGHT"}
         Me.BTN_DELETE_WALL_RIGHT = New Elegant.Ui.Button() With {.Name = "BTN_DELETE_WALL_RIGHT", .Text = "DELETE WALL RIGHT"}
         Me.Panel20 = New Elegant.Ui.Panel() With {.Name = "Panel20"}
@@ -1051,13 +1051,13 @@ Partial Class DeepMainElegant
         Me.TOG_FEM_Uexcess = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_Uexcess", .Text = "FEM Uexcess"}
         Me.Separator116 = New Elegant.Ui.Separator() With {.Name = "Separator116"}
         Me.BTN_EditBearingPlates = New Elegant.Ui.Button() With {.Name = "BTN_EditBearingPlates", .Text = "EditBearingPlates"}
-        Me.TimerVoice = New System.Windows.Forms.Timer() With {.Name = "TimerVoice"}
+        Me.TimerVoice = New System.Windows.Forms.Timer()
         Me.BTN_SteppedWalls_Opt = New Elegant.Ui.Button() With {.Name = "BTN_SteppedWalls_Opt", .Text = "SteppedWalls Opt"}
         Me.Separator117 = New Elegant.Ui.Separator() With {.Name = "Separator117"}
         Me.BTN_RollerLoads = New Elegant.Ui.Button() With {.Name = "BTN_RollerLoads", .Text = "RollerLoads"}
         Me.BTN_FEM_STAGE_OPTIONS = New Elegant.Ui.Button() With {.Name = "BTN_FEM_STAGE_OPTIONS", .Text = "FEM STAGE OPTIONS"}
         Me.DRP_Opt3D = New Elegant.Ui.DropDown() With {.Name = "DRP_Opt3D", .Text = "Opt3D"}
-        Me.PopupMenu71 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu71"}
+        Me.PopupMenu71 = New Elegant.Ui.PopupMenu()
         Me.BTN_OptSTRUTS3D_Exist = New Elegant.Ui.Button() With {.Name = "BTN_OptSTRUTS3D_Exist", .Text = "OptSTRUTS3D Exist"}
         Me.Separator118 = New Elegant.Ui.Separator() With {.Name = "Separator118"}
         Me.BTN_Move3Dlevel = New Elegant.Ui.Button() With {.Name = "BTN_Move3Dlevel", .Text = "Move3Dlevel"}
@@ -1107,13 +1107,13 @@ Partial Class DeepMainElegant
         Me.BTN_AdvancedSoilEstimation = New Elegant.Ui.Button() With {.Name = "BTN_AdvancedSoilEstimation", .Text = "AdvancedSoilEstimation"}
         Me.BTN_ViewStatSoil = New Elegant.Ui.Button() With {.Name = "BTN_ViewStatSoil", .Text = "ViewStatSoil"}
         Me.SPLT_CPT = New Elegant.Ui.SplitButton() With {.Name = "SPLT_CPT", .Text = "CPT"}
-        Me.PopupMenu72 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu72"}
+        Me.PopupMenu72 = New Elegant.Ui.PopupMenu()
         Me.TOG_CPT_qt2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CPT_qt2", .Text = "CPT qt2"}
         Me.TOG_CPT_SBTn2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CPT_SBTn2", .Text = "CPT SBTn2"}
         Me.TOG_CPT_fs2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CPT_fs2", .Text = "CPT fs2"}
         Me.TOG_CPT_u22 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CPT_u22", .Text = "CPT u22"}
         Me.SPLT_STATISTICAL_RES = New Elegant.Ui.SplitButton() With {.Name = "SPLT_STATISTICAL_RES", .Text = "STATISTICAL RES"}
-        Me.PopupMenu73 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu73"}
+        Me.PopupMenu73 = New Elegant.Ui.PopupMenu()
         Me.Separator128 = New Elegant.Ui.Separator() With {.Name = "Separator128"}
         Me.TOG_EST_DENSITY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EST_DENSITY", .Text = "EST DENSITY"}
         Me.TOG_EST_FRICTION = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EST_FRICTION", .Text = "EST FRICTION"}
@@ -1147,7 +1147,7 @@ Partial Class DeepMainElegant
         Me.BTN_MODS = New Elegant.Ui.Button() With {.Name = "BTN_MODS", .Text = "MODS"}
         Me.BTN_Drive_AASHTO = New Elegant.Ui.Button() With {.Name = "BTN_Drive_AASHTO", .Text = "Drive AASHTO"}
         Me.DRP_FEM_Arrows = New Elegant.Ui.DropDown() With {.Name = "DRP_FEM_Arrows", .Text = "FEM Arrows"}
-        Me.PopupMenu74 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu74"}
+        Me.PopupMenu74 = New Elegant.Ui.PopupMenu()
         Me.TOG_FEM_DISP_NO_ARROWS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_DISP_NO_ARROWS", .Text = "FEM DISP NO ARROWS"}
         Me.TOG_FEM_DISP_COMB = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_DISP_COMB", .Text = "FEM DISP COMB"}
         Me.TOG_FEM_DISP_DX = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_DISP_DX", .Text = "FEM DISP DX"}
@@ -1167,7 +1167,7 @@ Partial Class DeepMainElegant
         Me.BTN_SCODES_GEN_BS_6349 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_BS_6349", .Text = "SCODES GEN BS 6349"}
         Me.TOG_TIDAL = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TIDAL", .Text = "TIDAL"}
         Me.SPLT_BEARING_CAP = New Elegant.Ui.SplitButton() With {.Name = "SPLT_BEARING_CAP", .Text = "BEARING CAP"}
-        Me.PopupMenu75 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu75"}
+        Me.PopupMenu75 = New Elegant.Ui.PopupMenu()
         Me.TOG_BC_Vesic_1973 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_BC_Vesic_1973", .Text = "BC Vesic 1973"}
         Me.TOG_BC_Meyerhoff_1963 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_BC_Meyerhoff_1963", .Text = "BC Meyerhoff 1963"}
         Me.TOG_BC_HANSEN_1970 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_BC_HANSEN_1970", .Text = "BC HANSEN 1970"}
@@ -1200,7 +1200,7 @@ Partial Class DeepMainElegant
         Me.CBX_Sens_Variable = New Elegant.Ui.ComboBox() With {.Name = "CBX_Sens_Variable"}
         Me.TOG_FEM_PERFORM_C_PHI = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_PERFORM_C_PHI", .Text = "FEM PERFORM C PHI"}
         Me.DRP_FE_SEC = New Elegant.Ui.DropDown() With {.Name = "DRP_FE_SEC", .Text = "FE SEC"}
-        Me.PopupMenu76 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu76"}
+        Me.PopupMenu76 = New Elegant.Ui.PopupMenu()
         Me.TOG_DRAW_FE_SECTION = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_FE_SECTION", .Text = "DRAW FE SECTION"}
         Me.TOG_FE_SECTIONS_HIDE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FE_SECTIONS_HIDE", .Text = "FE SECTIONS HIDE"}
         Me.BTN_SOE_FOOTINGS_NL = New Elegant.Ui.Button() With {.Name = "BTN_SOE_FOOTINGS_NL", .Text = "SOE FOOTINGS NL"}
@@ -1224,7 +1224,7 @@ Partial Class DeepMainElegant
         Me.TXT_Wait = New Elegant.Ui.TextBox() With {.Name = "TXT_Wait"}
         Me.Separator141 = New Elegant.Ui.Separator() With {.Name = "Separator141"}
         Me.DRP_INCL_CONTOURS = New Elegant.Ui.DropDown() With {.Name = "DRP_INCL_CONTOURS", .Text = "INCL CONTOURS"}
-        Me.PopupMenu77 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu77"}
+        Me.PopupMenu77 = New Elegant.Ui.PopupMenu()
         Me.TOG_INCL_CONT_NONE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_INCL_CONT_NONE", .Text = "INCL CONT NONE"}
         Me.TOG_INCL_CONT_POLAR = New Elegant.Ui.ToggleButton() With {.Name = "TOG_INCL_CONT_POLAR", .Text = "INCL CONT POLAR"}
         Me.TOG_INCL_CONT_X = New Elegant.Ui.ToggleButton() With {.Name = "TOG_INCL_CONT_X", .Text = "INCL CONT X"}
@@ -1236,7 +1236,7 @@ Partial Class DeepMainElegant
         Me.TOG_INCL_DISP_POLAR = New Elegant.Ui.ToggleButton() With {.Name = "TOG_INCL_DISP_POLAR", .Text = "INCL DISP POLAR"}
         Me.TOG_INCL_DISP_TOP_VIEW = New Elegant.Ui.ToggleButton() With {.Name = "TOG_INCL_DISP_TOP_VIEW", .Text = "INCL DISP TOP VIEW"}
         Me.SPLT_CONNECT_SENSOR = New Elegant.Ui.SplitButton() With {.Name = "SPLT_CONNECT_SENSOR", .Text = "CONNECT SENSOR"}
-        Me.PopupMenu78 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu78"}
+        Me.PopupMenu78 = New Elegant.Ui.PopupMenu()
         Me.Separator1423 = New Elegant.Ui.Separator() With {.Name = "Separator1423"}
         Me.BTN_SensorConnectToSup = New Elegant.Ui.Button() With {.Name = "BTN_SensorConnectToSup", .Text = "SensorConnectToSup"}
         Me.Separator142 = New Elegant.Ui.Separator() With {.Name = "Separator142"}
@@ -1255,7 +1255,7 @@ Partial Class DeepMainElegant
         Me.Separator143_DD = New Elegant.Ui.Separator() With {.Name = "Separator143_DD"}
         Me.BTN_ViewSensorsToBuildings = New Elegant.Ui.Button() With {.Name = "BTN_ViewSensorsToBuildings", .Text = "ViewSensorsToBuildings"}
         Me.BTN_AddSensorToExtStructreConnect = New Elegant.Ui.Button() With {.Name = "BTN_AddSensorToExtStructreConnect", .Text = "AddSensorToExtStructreConnect"}
-        Me.PopupMenu79 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu79"}
+        Me.PopupMenu79 = New Elegant.Ui.PopupMenu()
         Me.TOG_VIEW_BUILDING_ALERT_STATUS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_VIEW_BUILDING_ALERT_STATUS", .Text = "VIEW BUILDING ALERT STATUS"}
         Me.Separator1433 = New Elegant.Ui.Separator() With {.Name = "Separator1433"}
         Me.BTN_InclMomentList = New Elegant.Ui.Button() With {.Name = "BTN_InclMomentList", .Text = "InclMomentList"}
@@ -1269,11 +1269,11 @@ Partial Class DeepMainElegant
         Me.TOG_SHOW_INCL_STAGE_MOMENT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SHOW_INCL_STAGE_MOMENT", .Text = "SHOW INCL STAGE MOMENT"}
         Me.BTN_StageInclinoManualEdit = New Elegant.Ui.Button() With {.Name = "BTN_StageInclinoManualEdit", .Text = "StageInclinoManualEdit"}
         Me.SPLT_TOPO = New Elegant.Ui.SplitButton() With {.Name = "SPLT_TOPO", .Text = "TOPO"}
-        Me.PopupMenu80 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu80"}
+        Me.PopupMenu80 = New Elegant.Ui.PopupMenu()
         Me.BTN_TOPO_ImportUpdatePTS = New Elegant.Ui.Button() With {.Name = "BTN_TOPO_ImportUpdatePTS", .Text = "TOPO ImportUpdatePTS"}
         Me.BTN_SensorSummaryTable = New Elegant.Ui.Button() With {.Name = "BTN_SensorSummaryTable", .Text = "SensorSummaryTable"}
         Me.SPLT_TimeLine = New Elegant.Ui.SplitButton() With {.Name = "SPLT_TimeLine", .Text = "TimeLine"}
-        Me.PopupMenu81 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu81"}
+        Me.PopupMenu81 = New Elegant.Ui.PopupMenu()
         Me.BTN_EditTimeLineEvents = New Elegant.Ui.Button() With {.Name = "BTN_EditTimeLineEvents", .Text = "EditTimeLineEvents"}
         Me.BTN_EraseAllTimeLineEvents = New Elegant.Ui.Button() With {.Name = "BTN_EraseAllTimeLineEvents", .Text = "EraseAllTimeLineEvents"}
         Me.Separator144V = New Elegant.Ui.Separator() With {.Name = "Separator144V"}
@@ -1296,7 +1296,7 @@ Partial Class DeepMainElegant
         Me.TOG_Tunnel_Settlement_Consolidation = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Tunnel_Settlement_Consolidation", .Text = "Tunnel Settlement Consolidation"}
         Me.Separator144 = New Elegant.Ui.Separator() With {.Name = "Separator144"}
         Me.SPLT_SurfaceElevations = New Elegant.Ui.SplitButton() With {.Name = "SPLT_SurfaceElevations", .Text = "SurfaceElevations"}
-        Me.PopupMenu82 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu82"}
+        Me.PopupMenu82 = New Elegant.Ui.PopupMenu()
         Me.Separator145a = New Elegant.Ui.Separator() With {.Name = "Separator145a"}
         Me.TOG_SURFACEEL_DO_NOTSHOW = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SURFACEEL_DO_NOTSHOW", .Text = "SURFACEEL DO NOTSHOW"}
         Me.TOG_SURFACEEL_SHADED_CONTOURS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SURFACEEL_SHADED_CONTOURS", .Text = "SURFACEEL SHADED CONTOURS"}
@@ -1316,7 +1316,7 @@ Partial Class DeepMainElegant
         Me.Separator145t1 = New Elegant.Ui.Separator() With {.Name = "Separator145t1"}
         Me.BTN_ConnectTopoToDS = New Elegant.Ui.Button() With {.Name = "BTN_ConnectTopoToDS", .Text = "ConnectTopoToDS"}
         Me.DRP_TOPO_DS_VIEW = New Elegant.Ui.DropDown() With {.Name = "DRP_TOPO_DS_VIEW", .Text = "TOPO DS VIEW"}
-        Me.PopupMenu83 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu83"}
+        Me.PopupMenu83 = New Elegant.Ui.PopupMenu()
         Me.TOG_TOPO_DS_VIEW_CLEAR = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TOPO_DS_VIEW_CLEAR", .Text = "TOPO DS VIEW CLEAR"}
         Me.TOG_TOPO_DS_VIEW_Dxyz = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TOPO_DS_VIEW_Dxyz", .Text = "TOPO DS VIEW Dxyz"}
         Me.TOG_TOPO_DS_VIEW_DxDS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TOPO_DS_VIEW_DxDS", .Text = "TOPO DS VIEW DxDS"}
@@ -1331,7 +1331,7 @@ Partial Class DeepMainElegant
         Me.Separator147 = New Elegant.Ui.Separator() With {.Name = "Separator147"}
         Me.TOG_DS_ForceKaFactorAASHTO = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DS_ForceKaFactorAASHTO", .Text = "DS ForceKaFactorAASHTO"}
         Me.SPLT_BuildingDamageCost = New Elegant.Ui.SplitButton() With {.Name = "SPLT_BuildingDamageCost", .Text = "BuildingDamageCost"}
-        Me.PopupMenu84 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu84"}
+        Me.PopupMenu84 = New Elegant.Ui.PopupMenu()
         Me.TOG_Damage_Cost_Do_NotPerform = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Damage_Cost_Do_NotPerform", .Text = "Damage Cost Do NotPerform"}
         Me.Separator148 = New Elegant.Ui.Separator() With {.Name = "Separator148"}
         Me.TOG_Damage_Cost_Perform = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Damage_Cost_Perform", .Text = "Damage Cost Perform"}
@@ -1344,7 +1344,7 @@ Partial Class DeepMainElegant
         Me.BTN_EXT_Damage_AllStructuresGlobal = New Elegant.Ui.Button() With {.Name = "BTN_EXT_Damage_AllStructuresGlobal", .Text = "EXT Damage AllStructuresGlobal"}
         Me.BTN_EXT_DamageIgnore = New Elegant.Ui.Button() With {.Name = "BTN_EXT_DamageIgnore", .Text = "EXT DamageIgnore"}
         Me.DRP_DAMAGE_COST_CONTOURS = New Elegant.Ui.DropDown() With {.Name = "DRP_DAMAGE_COST_CONTOURS", .Text = "DAMAGE COST CONTOURS"}
-        Me.PopupMenu85 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu85"}
+        Me.PopupMenu85 = New Elegant.Ui.PopupMenu()
         Me.TOG_DAMAGE_COST_CONTOUR_NONE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DAMAGE_COST_CONTOUR_NONE", .Text = "DAMAGE COST CONTOUR NONE"}
         Me.TOG_DAMAGE_COST_CONTOUR_AVERAGE_UNIT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DAMAGE_COST_CONTOUR_AVERAGE_UNIT", .Text = "DAMAGE COST CONTOUR AVERAGE UNIT"}
         Me.TOG_DAMAGE_COST_CONTOUR_COST95 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DAMAGE_COST_CONTOUR_COST95", .Text = "DAMAGE COST CONTOUR COST95"}
@@ -1357,7 +1357,7 @@ Partial Class DeepMainElegant
         Me.TOG_BDG_MultiThread = New Elegant.Ui.ToggleButton() With {.Name = "TOG_BDG_MultiThread", .Text = "BDG MultiThread"}
         Me.BTN_DGM_COST_CALC = New Elegant.Ui.Button() With {.Name = "BTN_DGM_COST_CALC", .Text = "DGM COST CALC"}
         Me.SPLT_3D_WIZ = New Elegant.Ui.SplitButton() With {.Name = "SPLT_3D_WIZ", .Text = "3D WIZ"}
-        Me.PopupMenu86 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu86"}
+        Me.PopupMenu86 = New Elegant.Ui.PopupMenu()
         Me.TOG_DRAW_2D_DESIGNSECTION = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_2D_DESIGNSECTION", .Text = "DRAW 2D DESIGNSECTION"}
         Me.TOG_TUNNEL_DS_QUICK_GEN = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TUNNEL_DS_QUICK_GEN", .Text = "TUNNEL DS QUICK GEN"}
         Me.Separator152_IMPGL = New Elegant.Ui.Separator() With {.Name = "Separator152_IMPGL"}
@@ -1380,7 +1380,7 @@ Partial Class DeepMainElegant
         Me.RibbonTab3D = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTab3D", .Text = "Tab3D"}
         Me.RibbonGroupMAP = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupMAP", .Text = "MAP"}
         Me.SPLT_BUILDINGS = New Elegant.Ui.SplitButton() With {.Name = "SPLT_BUILDINGS", .Text = "BUILDINGS"}
-        Me.PopupMenu87 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu87"}
+        Me.PopupMenu87 = New Elegant.Ui.PopupMenu()
         Me.Separator154E = New Elegant.Ui.Separator() With {.Name = "Separator154E"}
         Me.TOG_DRAW_PROJECT_REGION2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_PROJECT_REGION2", .Text = "DRAW PROJECT REGION2"}
         Me.BTN_ImportBuildingsGoogleMap2 = New Elegant.Ui.Button() With {.Name = "BTN_ImportBuildingsGoogleMap2", .Text = "ImportBuildingsGoogleMap2"}
@@ -1397,14 +1397,14 @@ Partial Class DeepMainElegant
         Me.RibbonGroup11 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup11", .Text = "RibbonGroup11"}
         Me.RibbonGroup3DGEN = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup3DGEN", .Text = "3DGEN"}
         Me.SPLT_Images = New Elegant.Ui.SplitButton() With {.Name = "SPLT_Images", .Text = "Images"}
-        Me.PopupMenu88 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu88"}
+        Me.PopupMenu88 = New Elegant.Ui.PopupMenu()
         Me.BTN_ImgPlan2 = New Elegant.Ui.Button() With {.Name = "BTN_ImgPlan2", .Text = "ImgPlan2"}
         Me.Panel23_3D = New Elegant.Ui.Panel() With {.Name = "Panel23_3D"}
         Me.LAB_SUP_LEV = New Elegant.Ui.Label() With {.Name = "LAB_SUP_LEV", .Text = "SUP LEV"}
         Me.Panel12 = New Elegant.Ui.Panel() With {.Name = "Panel12"}
         Me.RibbonGroup32 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup32", .Text = "RibbonGroup32"}
         Me.SPLT_MAP = New Elegant.Ui.SplitButton() With {.Name = "SPLT_MAP", .Text = "MAP"}
-        Me.PopupMenu89 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu89"}
+        Me.PopupMenu89 = New Elegant.Ui.PopupMenu()
         Me.BTN_MAP2 = New Elegant.Ui.ToggleButton() With {.Name = "BTN_MAP2", .Text = "MAP2"}
         Me.BTN_TunnelSettlementAllDS = New Elegant.Ui.Button() With {.Name = "BTN_TunnelSettlementAllDS", .Text = "TunnelSettlementAllDS"}
         Me.Separator139a = New Elegant.Ui.Separator() With {.Name = "Separator139a"}
@@ -1412,7 +1412,7 @@ Partial Class DeepMainElegant
         Me.Separator139d = New Elegant.Ui.Separator() With {.Name = "Separator139d"}
         Me.TOG_SHOW_DXY_UTILITIES = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SHOW_DXY_UTILITIES", .Text = "SHOW DXY UTILITIES"}
         Me.SplitButton2 = New Elegant.Ui.SplitButton() With {.Name = "SplitButton2", .Text = "SplitButton2"}
-        Me.PopupMenu90 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu90"}
+        Me.PopupMenu90 = New Elegant.Ui.PopupMenu()
         Me.ToggleButton2 = New Elegant.Ui.ToggleButton() With {.Name = "ToggleButton2", .Text = "gleButton2"}
         Me.TOG_UTL_CONTOURS_DZ = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UTL_CONTOURS_DZ", .Text = "UTL CONTOURS DZ"}
         Me.BTN_tunnelWizard = New Elegant.Ui.Button() With {.Name = "BTN_tunnelWizard", .Text = "tunnelWizard"}
@@ -1423,12 +1423,12 @@ Partial Class DeepMainElegant
         Me.Separator139CC = New Elegant.Ui.Separator() With {.Name = "Separator139CC"}
         Me.TOG_SHOW_3DCOST = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SHOW_3DCOST", .Text = "SHOW 3DCOST"}
         Me.SPLT_CALC_3D = New Elegant.Ui.SplitButton() With {.Name = "SPLT_CALC_3D", .Text = "CALC 3D"}
-        Me.PopupMenu91 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu91"}
+        Me.PopupMenu91 = New Elegant.Ui.PopupMenu()
         Me.BTN_CALC_3DFRAME = New Elegant.Ui.Button() With {.Name = "BTN_CALC_3DFRAME", .Text = "CALC 3DFRAME"}
         Me.BTN_Calc3D_CostONLY = New Elegant.Ui.Button() With {.Name = "BTN_Calc3D_CostONLY", .Text = "Calc3D CostONLY"}
         Me.BTN_ExamineSTRwithinDIST = New Elegant.Ui.Button() With {.Name = "BTN_ExamineSTRwithinDIST", .Text = "ExamineSTRwithinDIST"}
         Me.SPLT_Wizard2D = New Elegant.Ui.SplitButton() With {.Name = "SPLT_Wizard2D", .Text = "Wizard2D"}
-        Me.PopupMenu92 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu92"}
+        Me.PopupMenu92 = New Elegant.Ui.PopupMenu()
         Me.BTN_SOE_Wizard = New Elegant.Ui.Button() With {.Name = "BTN_SOE_Wizard", .Text = "SOE Wizard"}
         Me.BTN_BasementWiz = New Elegant.Ui.Button() With {.Name = "BTN_BasementWiz", .Text = "BasementWiz"}
         Me.BTN_StationWizFull = New Elegant.Ui.Button() With {.Name = "BTN_StationWizFull", .Text = "StationWizFull"}
@@ -1442,19 +1442,19 @@ Partial Class DeepMainElegant
         Me.BTN_Gen_BasementWallsALL = New Elegant.Ui.Button() With {.Name = "BTN_Gen_BasementWallsALL", .Text = "Gen BasementWallsALL"}
         Me.TOG_HIDE_EXTRUDED_STRUCTURES = New Elegant.Ui.ToggleButton() With {.Name = "TOG_HIDE_EXTRUDED_STRUCTURES", .Text = "HIDE EXTRUDED STRUCTURES"}
         Me.DRP_FEM_q = New Elegant.Ui.DropDown() With {.Name = "DRP_FEM_q", .Text = "FEM q"}
-        Me.PopupMenu93 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu93"}
+        Me.PopupMenu93 = New Elegant.Ui.PopupMenu()
         Me.TOG_FEMQ_qx = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMQ_qx", .Text = "FEMQ qx"}
         Me.TOG_FEMQ_qy = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMQ_qy", .Text = "FEMQ qy"}
         Me.TOG_FEMQ_absq = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMQ_absq", .Text = "FEMQ absq"}
         Me.RBTN_Results_CPHI = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_CPHI", .Text = "Results CPHI"}
         Me.DRP_FEM_sprin = New Elegant.Ui.DropDown() With {.Name = "DRP_FEM_sprin", .Text = "FEM sprin"}
-        Me.PopupMenu94 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu94"}
+        Me.PopupMenu94 = New Elegant.Ui.PopupMenu()
         Me.TOG_FEMprin_s1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMprin_s1", .Text = "FEMprin s1"}
         Me.TOG_FEMprin_s2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMprin_s2", .Text = "FEMprin s2"}
         Me.TOG_FEMprin_s3 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMprin_s3", .Text = "FEMprin s3"}
         Me.RBTM_Water_UnconfinedFlow = New Elegant.Ui.Button() With {.Name = "RBTM_Water_UnconfinedFlow", .Text = "Water UnconfinedFlow"}
         Me.DRP_FE_SHOW = New Elegant.Ui.DropDown() With {.Name = "DRP_FE_SHOW", .Text = "FE SHOW"}
-        Me.PopupMenu95 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu95"}
+        Me.PopupMenu95 = New Elegant.Ui.PopupMenu()
         Me.TOG_DRAW_FE_ShowEle = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_FE_ShowEle", .Text = "DRAW FE ShowEle"}
         Me.TOG_DRAW_FE_ShowNodes = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_FE_ShowNodes", .Text = "DRAW FE ShowNodes"}
         Me.Separator139BCC = New Elegant.Ui.Separator() With {.Name = "Separator139BCC"}
@@ -1471,28 +1471,28 @@ Partial Class DeepMainElegant
         Me.BTN_DAMAGE_UTIL_ONLY = New Elegant.Ui.Button() With {.Name = "BTN_DAMAGE_UTIL_ONLY", .Text = "DAMAGE UTIL ONLY"}
         Me.TOG_UTL_CONTOURS_DAMAGESCORE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UTL_CONTOURS_DAMAGESCORE", .Text = "UTL CONTOURS DAMAGESCORE"}
         Me.SPLT_UTIL_DAMAGE_CLASS = New Elegant.Ui.SplitButton() With {.Name = "SPLT_UTIL_DAMAGE_CLASS", .Text = "UTIL DAMAGE CLASS"}
-        Me.PopupMenu96 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu96"}
+        Me.PopupMenu96 = New Elegant.Ui.PopupMenu()
         Me.BTN_UTL_PROF_EDIT = New Elegant.Ui.Button() With {.Name = "BTN_UTL_PROF_EDIT", .Text = "UTL PROF EDIT"}
         Me.BTN_UTL_PROF_RESET = New Elegant.Ui.Button() With {.Name = "BTN_UTL_PROF_RESET", .Text = "UTL PROF RESET"}
         Me.BTN_UTL_PROF_ADD_NEW = New Elegant.Ui.Button() With {.Name = "BTN_UTL_PROF_ADD_NEW", .Text = "UTL PROF ADD NEW"}
         Me.BTN_UTL_DMG_DEL = New Elegant.Ui.Button() With {.Name = "BTN_UTL_DMG_DEL", .Text = "UTL DMG DEL"}
         Me.SPLT_UTL_DAMAGE_COST = New Elegant.Ui.SplitButton() With {.Name = "SPLT_UTL_DAMAGE_COST", .Text = "UTL DAMAGE COST"}
         Me.SPLT_TRANSPORTATION = New Elegant.Ui.SplitButton() With {.Name = "SPLT_TRANSPORTATION", .Text = "TRANSPORTATION"}
-        Me.PopupMenu97 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu97"}
+        Me.PopupMenu97 = New Elegant.Ui.PopupMenu()
         Me.BTN_TransportCalc = New Elegant.Ui.Button() With {.Name = "BTN_TransportCalc", .Text = "TransportCalc"}
         Me.BTN_TrimSurfaceBeyondProject = New Elegant.Ui.Button() With {.Name = "BTN_TrimSurfaceBeyondProject", .Text = "TrimSurfaceBeyondProject"}
         Me.TOG_ADD_3DRAKER = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ADD_3DRAKER", .Text = "ADD 3DRAKER"}
         Me.Separator156cc = New Elegant.Ui.Separator() With {.Name = "Separator156cc"}
         Me.BTN_TrasportServiceLevels = New Elegant.Ui.Button() With {.Name = "BTN_TrasportServiceLevels", .Text = "TrasportServiceLevels"}
         Me.SPLT_PointsOfInterest = New Elegant.Ui.SplitButton() With {.Name = "SPLT_PointsOfInterest", .Text = "PointsOfInterest"}
-        Me.PopupMenu98 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu98"}
+        Me.PopupMenu98 = New Elegant.Ui.PopupMenu()
         Me.TOG_PointOfInterestAdd = New Elegant.Ui.ToggleButton() With {.Name = "TOG_PointOfInterestAdd", .Text = "PointOfInterestAdd"}
         Me.BTN_PointOfInterestGENAUTO = New Elegant.Ui.Button() With {.Name = "BTN_PointOfInterestGENAUTO", .Text = "PointOfInterestGENAUTO"}
         Me.BTN_PointsOfInterestDelete = New Elegant.Ui.Button() With {.Name = "BTN_PointsOfInterestDelete", .Text = "PointsOfInterestDelete"}
         Me.BTN_RoutingOptions = New Elegant.Ui.Button() With {.Name = "BTN_RoutingOptions", .Text = "RoutingOptions"}
         Me.SeparatorTRV = New Elegant.Ui.Separator() With {.Name = "SeparatorTRV"}
         Me.SPLT_TRANSPORT_RESULTS = New Elegant.Ui.SplitButton() With {.Name = "SPLT_TRANSPORT_RESULTS", .Text = "TRANSPORT RESULTS"}
-        Me.PopupMenu99 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu99"}
+        Me.PopupMenu99 = New Elegant.Ui.PopupMenu()
         Me.TOG_TRANSPORT_None = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TRANSPORT_None", .Text = "TRANSPORT None"}
         Me.TOG_TRANSPORT_SERVICELEVEL = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TRANSPORT_SERVICELEVEL", .Text = "TRANSPORT SERVICELEVEL"}
         Me.Separator156 = New Elegant.Ui.Separator() With {.Name = "Separator156"}
@@ -1502,7 +1502,7 @@ Partial Class DeepMainElegant
         Me.Separator157 = New Elegant.Ui.Separator() With {.Name = "Separator157"}
         Me.BTN_WALESEG_RECONNECT = New Elegant.Ui.Button() With {.Name = "BTN_WALESEG_RECONNECT", .Text = "WALESEG RECONNECT"}
         Me.DRP_SETTLVIEW_OPT = New Elegant.Ui.DropDown() With {.Name = "DRP_SETTLVIEW_OPT", .Text = "SETTLVIEW OPT"}
-        Me.PopupMenu100 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu100"}
+        Me.PopupMenu100 = New Elegant.Ui.PopupMenu()
         Me.TOG_SETTL_3D_NO_PT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SETTL_3D_NO_PT", .Text = "SETTL 3D NO PT"}
         Me.TOG_SETTL_3D_SHOW_DV = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SETTL_3D_SHOW_DV", .Text = "SETTL 3D SHOW DV"}
         Me.TOG_MoveMapRef = New Elegant.Ui.ToggleButton() With {.Name = "TOG_MoveMapRef", .Text = "MoveMapRef"}
@@ -1511,7 +1511,7 @@ Partial Class DeepMainElegant
         Me.BTN_edit_Time_Histories = New Elegant.Ui.Button() With {.Name = "BTN_edit_Time_Histories", .Text = "edit Time Histories"}
         Me.RibbonGroupPanel_EQ5 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel_EQ5", .Text = "EQ5"}
         Me.BTN_FEM_Seismic_Mode = New Elegant.Ui.DropDown() With {.Name = "BTN_FEM_Seismic_Mode", .Text = "FEM Seismic Mode"}
-        Me.PopupMenu101 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu101"}
+        Me.PopupMenu101 = New Elegant.Ui.PopupMenu()
         Me.BTN_FEM_SEISMIC_PSEUDOSTATIC = New Elegant.Ui.Button() With {.Name = "BTN_FEM_SEISMIC_PSEUDOSTATIC", .Text = "FEM SEISMIC PSEUDOSTATIC"}
         Me.BTN_FEM_SEISMIC_TIMEHISTORY = New Elegant.Ui.Button() With {.Name = "BTN_FEM_SEISMIC_TIMEHISTORY", .Text = "FEM SEISMIC TIMEHISTORY"}
         Me.Ribbon_Dynamic_PostProcess = New Elegant.Ui.RibbonGroup() With {.Name = "Ribbon_Dynamic_PostProcess", .Text = "Dynamic PostProcess"}
@@ -1521,7 +1521,7 @@ Partial Class DeepMainElegant
         Me.Separator159E = New Elegant.Ui.Separator() With {.Name = "Separator159E"}
         Me.BTN_ImportUtilitiesShapeFile = New Elegant.Ui.Button() With {.Name = "BTN_ImportUtilitiesShapeFile", .Text = "ImportUtilitiesShapeFile"}
         Me.BTN_ImportSubwayLinesShapeFiles = New Elegant.Ui.Button() With {.Name = "BTN_ImportSubwayLinesShapeFiles", .Text = "ImportSubwayLinesShapeFiles"}
-        Me.VideoTimerdyn = New System.Windows.Forms.Timer() With {.Name = "VideoTimerdyn"}
+        Me.VideoTimerdyn = New System.Windows.Forms.Timer()
         Me.TOG_IgnoreHoopAction = New Elegant.Ui.ToggleButton() With {.Name = "TOG_IgnoreHoopAction", .Text = "IgnoreHoopAction"}
         Me.Separator159 = New Elegant.Ui.Separator() With {.Name = "Separator159"}
         Me.BTN_ImportSoils = New Elegant.Ui.Button() With {.Name = "BTN_ImportSoils", .Text = "ImportSoils"}
@@ -1536,17 +1536,17 @@ Partial Class DeepMainElegant
         Me.TXT_MSE_PHI_STR = New Elegant.Ui.TextBox() With {.Name = "TXT_MSE_PHI_STR"}
         Me.Separator161GR = New Elegant.Ui.Separator() With {.Name = "Separator161GR"}
         Me.GRP_GRAV_ROT_FS = New Elegant.Ui.DropDown() With {.Name = "GRP_GRAV_ROT_FS", .Text = "GRP GRAV ROT FS"}
-        Me.PopupMenu102 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu102"}
+        Me.PopupMenu102 = New Elegant.Ui.PopupMenu()
         Me.TOG_GRV_SUP_0 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_GRV_SUP_0", .Text = "GRV SUP 0"}
         Me.TOG_GRV_SUP_1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_GRV_SUP_1", .Text = "GRV SUP 1"}
         Me.TOG_GRV_SUP_2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_GRV_SUP_2", .Text = "GRV SUP 2"}
         Me.DRP_MSE_Sliding = New Elegant.Ui.DropDown() With {.Name = "DRP_MSE_Sliding", .Text = "MSE Sliding"}
-        Me.PopupMenu103 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu103"}
+        Me.PopupMenu103 = New Elegant.Ui.PopupMenu()
         Me.TOG_MSE_SLIDE_0 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_MSE_SLIDE_0", .Text = "MSE SLIDE 0"}
         Me.TOG_MSE_SLIDE_1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_MSE_SLIDE_1", .Text = "MSE SLIDE 1"}
         Me.Separator161MSE = New Elegant.Ui.Separator() With {.Name = "Separator161MSE"}
         Me.DRP_MSE_BEARING = New Elegant.Ui.DropDown() With {.Name = "DRP_MSE_BEARING", .Text = "MSE BEARING"}
-        Me.PopupMenu104 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu104"}
+        Me.PopupMenu104 = New Elegant.Ui.PopupMenu()
         Me.TOG_MSE_BEARING_0 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_MSE_BEARING_0", .Text = "MSE BEARING 0"}
         Me.TOG_MSE_BEARING_1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_MSE_BEARING_1", .Text = "MSE BEARING 1"}
         Me.TOG_GRAVITY_AVERAGE_BEARING_STRESS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_GRAVITY_AVERAGE_BEARING_STRESS", .Text = "GRAVITY AVERAGE BEARING STRESS"}
@@ -1557,7 +1557,7 @@ Partial Class DeepMainElegant
         Me.Separator161CC = New Elegant.Ui.Separator() With {.Name = "Separator161CC"}
         Me.BTN_ConsequenceLevel = New Elegant.Ui.Button() With {.Name = "BTN_ConsequenceLevel", .Text = "ConsequenceLevel"}
         Me.DRP_CODES_CAN = New Elegant.Ui.DropDown() With {.Name = "DRP_CODES_CAN", .Text = "CODES CAN"}
-        Me.PopupMenu105 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu105"}
+        Me.PopupMenu105 = New Elegant.Ui.PopupMenu()
         Me.BTN_LC_CAN_NR24 = New Elegant.Ui.Button() With {.Name = "BTN_LC_CAN_NR24", .Text = "LC CAN NR24"}
         Me.BTN_LC_CAN_NR24_28_CRANES = New Elegant.Ui.Button() With {.Name = "BTN_LC_CAN_NR24_28_CRANES", .Text = "LC CAN NR24 28 CRANES"}
         Me.Separator161 = New Elegant.Ui.Separator() With {.Name = "Separator161"}
@@ -1568,7 +1568,7 @@ Partial Class DeepMainElegant
         Me.TXT_ViewHeight = New Elegant.Ui.NumericUpDown() With {.Name = "TXT_ViewHeight"}
         Me.RibbonGroup33STC = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup33STC", .Text = "33STC"}
         Me.DRP_DRAW_STONE_COL = New Elegant.Ui.DropDown() With {.Name = "DRP_DRAW_STONE_COL", .Text = "DRAW STONE COL"}
-        Me.PopupMenu106 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu106"}
+        Me.PopupMenu106 = New Elegant.Ui.PopupMenu()
         Me.TOG_DRAW_STONE_COLUMN = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_STONE_COLUMN", .Text = "DRAW STONE COLUMN"}
         Me.TOG_DRAW_STONE_COLUMN_GROUP = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_STONE_COLUMN_GROUP", .Text = "DRAW STONE COLUMN GROUP"}
         Me.BTN_STONEC_DEL_ALL = New Elegant.Ui.Button() With {.Name = "BTN_STONEC_DEL_ALL", .Text = "STONEC DEL ALL"}
@@ -1595,7 +1595,7 @@ Partial Class DeepMainElegant
         Me.BTN_SourcePointsRegen = New Elegant.Ui.Button() With {.Name = "BTN_SourcePointsRegen", .Text = "SourcePointsRegen"}
         Me.BTN_DeleteLeftWall = New Elegant.Ui.Button() With {.Name = "BTN_DeleteLeftWall", .Text = "DeleteLeftWall"}
         Me.SPLT_BIM = New Elegant.Ui.SplitButton() With {.Name = "SPLT_BIM", .Text = "BIM"}
-        Me.PopupMenu107 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu107"}
+        Me.PopupMenu107 = New Elegant.Ui.PopupMenu()
         Me.BTN_ExportBIMfile = New Elegant.Ui.Button() With {.Name = "BTN_ExportBIMfile", .Text = "ExportBIMfile"}
         Me.BTN_TrainTravelAnalysisResults = New Elegant.Ui.Button() With {.Name = "BTN_TrainTravelAnalysisResults", .Text = "TrainTravelAnalysisResults"}
         Me.Separator165CC = New Elegant.Ui.Separator() With {.Name = "Separator165CC"}
@@ -1610,7 +1610,7 @@ Partial Class DeepMainElegant
         Me.TXT_FS_Panel_hanging = New Elegant.Ui.TextBox() With {.Name = "TXT_FS_Panel_hanging"}
         Me.TXT_FS_GasketTunnel = New Elegant.Ui.TextBox() With {.Name = "TXT_FS_GasketTunnel"}
         Me.SPLT_SUBWAY_OPTIMIZER = New Elegant.Ui.SplitButton() With {.Name = "SPLT_SUBWAY_OPTIMIZER", .Text = "SUBWAY OPTIMIZER"}
-        Me.PopupMenu108 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu108"}
+        Me.PopupMenu108 = New Elegant.Ui.PopupMenu()
         Me.BTN_SUBWAY_OPT_PERFORM = New Elegant.Ui.Button() With {.Name = "BTN_SUBWAY_OPT_PERFORM", .Text = "SUBWAY OPT PERFORM"}
         Me.Separator1651 = New Elegant.Ui.Separator() With {.Name = "Separator1651"}
         Me.BTN_SUBWAYOPT_GEN_STATIONS_FROM_ROADS = New Elegant.Ui.Button() With {.Name = "BTN_SUBWAYOPT_GEN_STATIONS_FROM_ROADS", .Text = "SUBWAYOPT GEN STATIONS FROM ROADS"}
@@ -1624,13 +1624,13 @@ Partial Class DeepMainElegant
         Me.TOG_SUBWAYOPT_SHOW_STATIONS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SUBWAYOPT_SHOW_STATIONS", .Text = "SUBWAYOPT SHOW STATIONS"}
         Me.TOG_OPTIMIZE_TUNNEL_LINING = New Elegant.Ui.ToggleButton() With {.Name = "TOG_OPTIMIZE_TUNNEL_LINING", .Text = "OPTIMIZE TUNNEL LINING"}
         Me.DRP_Tunnel2D = New Elegant.Ui.DropDown() With {.Name = "DRP_Tunnel2D", .Text = "Tunnel2D"}
-        Me.PopupMenu109 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu109"}
+        Me.PopupMenu109 = New Elegant.Ui.PopupMenu()
         Me.TOG_FEM_HideTunnelResults = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_HideTunnelResults", .Text = "FEM HideTunnelResults"}
         Me.TOG_SHOW_TUNNEL_JOINT_STRESSES = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SHOW_TUNNEL_JOINT_STRESSES", .Text = "SHOW TUNNEL JOINT STRESSES"}
         Me.TOG_TUNNEL_JOINT_ROTATIONS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TUNNEL_JOINT_ROTATIONS", .Text = "TUNNEL JOINT ROTATIONS"}
         Me.BTN_TunnelDataOpts = New Elegant.Ui.Button() With {.Name = "BTN_TunnelDataOpts", .Text = "TunnelDataOpts"}
         Me.SPLT_TUNNEL_ANALYSIS_OPTS = New Elegant.Ui.SplitButton() With {.Name = "SPLT_TUNNEL_ANALYSIS_OPTS", .Text = "TUNNEL ANALYSIS OPTS"}
-        Me.PopupMenu110 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu110"}
+        Me.PopupMenu110 = New Elegant.Ui.PopupMenu()
         Me.TOG_TUNNEL_SPRINGS_DO_NOT_RUN = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TUNNEL_SPRINGS_DO_NOT_RUN", .Text = "TUNNEL SPRINGS DO NOT RUN"}
         Me.TOG_MOVE_ROADS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_MOVE_ROADS", .Text = "MOVE ROADS"}
         Me.TOG_HideRoads = New Elegant.Ui.ToggleButton() With {.Name = "TOG_HideRoads", .Text = "HideRoads"}
@@ -1665,16 +1665,16 @@ Partial Class DeepMainElegant
         Me.Tool_Erase3 = New Elegant.Ui.ToggleButton() With {.Name = "Tool_Erase3", .Text = "Erase3"}
         Me.BTN_TrainSections = New Elegant.Ui.Button() With {.Name = "BTN_TrainSections", .Text = "TrainSections"}
         Me.SPLT_FEM3D_MODEL_OPT = New Elegant.Ui.SplitButton() With {.Name = "SPLT_FEM3D_MODEL_OPT", .Text = "FEM3D MODEL OPT"}
-        Me.PopupMenu111 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu111"}
+        Me.PopupMenu111 = New Elegant.Ui.PopupMenu()
         Me.BTN_FEM3D_MODEL_OPT = New Elegant.Ui.Button() With {.Name = "BTN_FEM3D_MODEL_OPT", .Text = "FEM3D MODEL OPT"}
         Me.SPLT_FEM3D_STAGE_OPTS = New Elegant.Ui.SplitButton() With {.Name = "SPLT_FEM3D_STAGE_OPTS", .Text = "FEM3D STAGE OPTS"}
-        Me.PopupMenu112 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu112"}
+        Me.PopupMenu112 = New Elegant.Ui.PopupMenu()
         Me.BTN_FEM3D_StageOpts = New Elegant.Ui.Button() With {.Name = "BTN_FEM3D_StageOpts", .Text = "FEM3D StageOpts"}
         Me.SPLT_RES_FEM3D_SOIL = New Elegant.Ui.SplitButton() With {.Name = "SPLT_RES_FEM3D_SOIL", .Text = "RES FEM3D SOIL"}
         Me.SPLT_RES_FEM3D_SUPPORTS = New Elegant.Ui.SplitButton() With {.Name = "SPLT_RES_FEM3D_SUPPORTS", .Text = "RES FEM3D SUPPORTS"}
         Me.SplitButton3 = New Elegant.Ui.SplitButton() With {.Name = "SplitButton3", .Text = "SplitButton3"}
         Me.SPLT_RES_FEM3D_WALLS = New Elegant.Ui.SplitButton() With {.Name = "SPLT_RES_FEM3D_WALLS", .Text = "RES FEM3D WALLS"}
-        Me.PopupMenu113 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu113"}
+        Me.PopupMenu113 = New Elegant.Ui.PopupMenu()
         Me.TOG_RESFEM_SOIL_NONE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_NONE", .Text = "RESFEM SOIL NONE"}
         Me.Separator168 = New Elegant.Ui.Separator() With {.Name = "Separator168"}
         Me.TOG_RESFEM_SOIL_Sxx = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_Sxx", .Text = "RESFEM SOIL Sxx"}
@@ -1688,7 +1688,7 @@ Partial Class DeepMainElegant
         Me.TOG_RESFEM_SOIL_DX = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_DX", .Text = "RESFEM SOIL DX"}
         Me.TOG_RESFEM_SOIL_DYY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_DYY", .Text = "RESFEM SOIL DYY"}
         Me.TOG_RESFEM_SOIL_DZZ = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_DZZ", .Text = "RESFEM SOIL DZZ"}
-        Me.PopupMenu114 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu114"}
+        Me.PopupMenu114 = New Elegant.Ui.PopupMenu()
         Me.TOG_RESFEM3_SUP_NONE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_NONE", .Text = "RESFEM3 SUP NONE"}
         Me.Separator171 = New Elegant.Ui.Separator() With {.Name = "Separator171"}
         Me.TOG_RESFEM3_SUP_AXIAL = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_AXIAL", .Text = "RESFEM3 SUP AXIAL"}
@@ -1706,24 +1706,24 @@ Partial Class DeepMainElegant
         Me.TOG_RESFEM3_SUP_DZZ = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_DZZ", .Text = "RESFEM3 SUP DZZ"}
         Me.Separator176 = New Elegant.Ui.Separator() With {.Name = "Separator176"}
         Me.SPLT_FEM3D_HIDE = New Elegant.Ui.SplitButton() With {.Name = "SPLT_FEM3D_HIDE", .Text = "FEM3D HIDE"}
-        Me.PopupMenu115 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu115"}
+        Me.PopupMenu115 = New Elegant.Ui.PopupMenu()
         Me.TOG_FEM3D_HIDE_SOIL = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_HIDE_SOIL", .Text = "FEM3D HIDE SOIL"}
         Me.TOG_FEM3D_HIDE_WALLS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_HIDE_WALLS", .Text = "FEM3D HIDE WALLS"}
         Me.TOG_FEM3D_HideBuildings = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_HideBuildings", .Text = "FEM3D HideBuildings"}
         Me.RibbonGroup33FEM3DSL = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup33FEM3DSL", .Text = "33FEM3DSL"}
         Me.SPLT_3D_SURFACES = New Elegant.Ui.SplitButton() With {.Name = "SPLT_3D_SURFACES", .Text = "3D SURFACES"}
-        Me.PopupMenu116 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu116"}
+        Me.PopupMenu116 = New Elegant.Ui.PopupMenu()
         Me.BTN_EDIT_GROUNDSURFACE = New Elegant.Ui.Button() With {.Name = "BTN_EDIT_GROUNDSURFACE", .Text = "EDIT GROUNDSURFACE"}
         Me.BTN_SURFACE_EXC_EDIT = New Elegant.Ui.Button() With {.Name = "BTN_SURFACE_EXC_EDIT", .Text = "SURFACE EXC EDIT"}
         Me.BTN_FEM3D_WATER = New Elegant.Ui.Button() With {.Name = "BTN_FEM3D_WATER", .Text = "FEM3D WATER"}
         Me.SPLT_3D_SOIL = New Elegant.Ui.SplitButton() With {.Name = "SPLT_3D_SOIL", .Text = "3D SOIL"}
-        Me.PopupMenu117 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu117"}
+        Me.PopupMenu117 = New Elegant.Ui.PopupMenu()
         Me.BTN_FEM3D_SOIL_STRATA_EDIT = New Elegant.Ui.Button() With {.Name = "BTN_FEM3D_SOIL_STRATA_EDIT", .Text = "FEM3D SOIL STRATA EDIT"}
         Me.Separator181 = New Elegant.Ui.Separator() With {.Name = "Separator181"}
         Me.TOG_RESFEM3_SUP_rx = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_rx", .Text = "RESFEM3 SUP rx"}
         Me.TOG_RESFEM3_SUP_ry = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_ry", .Text = "RESFEM3 SUP ry"}
         Me.TOG_RESFEM3_SUP_rz = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_rz", .Text = "RESFEM3 SUP rz"}
-        Me.PopupMenu118 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu118"}
+        Me.PopupMenu118 = New Elegant.Ui.PopupMenu()
         Me.TOG_RESFEM3_SHELL_NONE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_NONE", .Text = "RESFEM3 SHELL NONE"}
         Me.Separator177 = New Elegant.Ui.Separator() With {.Name = "Separator177"}
         Me.TOG_RESFEM3_SHELL_s11 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_s11", .Text = "RESFEM3 SHELL s11"}
@@ -1749,19 +1749,19 @@ Partial Class DeepMainElegant
         Me.RibbonGroup33 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup33", .Text = "RibbonGroup33"}
         Me.BTN_FEM3D_GEN_MESH = New Elegant.Ui.Button() With {.Name = "BTN_FEM3D_GEN_MESH", .Text = "FEM3D GEN MESH"}
         Me.SPLT_FEM3D_CALC = New Elegant.Ui.SplitButton() With {.Name = "SPLT_FEM3D_CALC", .Text = "FEM3D CALC"}
-        Me.PopupMenu119 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu119"}
+        Me.PopupMenu119 = New Elegant.Ui.PopupMenu()
         Me.BTN_FEM3D_CALC = New Elegant.Ui.Button() With {.Name = "BTN_FEM3D_CALC", .Text = "FEM3D CALC"}
         Me.BTN_FEM3D_CALC_FROM_LAST = New Elegant.Ui.Button() With {.Name = "BTN_FEM3D_CALC_FROM_LAST", .Text = "FEM3D CALC FROM LAST"}
         Me.TOG_FEM3D_SHOW_DEFORMED = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_SHOW_DEFORMED", .Text = "FEM3D SHOW DEFORMED"}
         Me.BTN_LAGGING_ARCHING = New Elegant.Ui.Button() With {.Name = "BTN_LAGGING_ARCHING", .Text = "LAGGING ARCHING"}
         Me.DRP_FEM3D_Undrained = New Elegant.Ui.DropDown() With {.Name = "DRP_FEM3D_Undrained", .Text = "FEM3D Undrained"}
-        Me.PopupMenu120 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu120"}
+        Me.PopupMenu120 = New Elegant.Ui.PopupMenu()
         Me.TOG_FEM3U_DesignSection = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3U_DesignSection", .Text = "FEM3U DesignSection"}
         Me.TOG_FEM3U_Drained = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3U_Drained", .Text = "FEM3U Drained"}
         Me.TOG_FEM3U_UNDRAINED = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3U_UNDRAINED", .Text = "FEM3U UNDRAINED"}
         Me.TOG_FEM3U_DEFAULT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3U_DEFAULT", .Text = "FEM3U DEFAULT"}
         Me.SPLT_FEM3D_WAT = New Elegant.Ui.SplitButton() With {.Name = "SPLT_FEM3D_WAT", .Text = "FEM3D WAT"}
-        Me.PopupMenu121 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu121"}
+        Me.PopupMenu121 = New Elegant.Ui.PopupMenu()
         Me.TOG_FEM3D_HYD = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_HYD", .Text = "FEM3D HYD"}
         Me.TOG_FEM3D_FLOW = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_FLOW", .Text = "FEM3D FLOW"}
         Me.TOG_FEM3D_HideWaterSurfaces = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_HideWaterSurfaces", .Text = "FEM3D HideWaterSurfaces"}
@@ -1788,7 +1788,7 @@ Partial Class DeepMainElegant
     End Sub
 
     Private Sub InitializeComponentPart6()
-        Me.PopupMenu122 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu122"}
+        Me.PopupMenu122 = New Elegant.Ui.PopupMenu()
         Me.BTN_3D_ADD_WALL_PERIMETER_SURCHARGES = New Elegant.Ui.Button() With {.Name = "BTN_3D_ADD_WALL_PERIMETER_SURCHARGES", .Text = "3D ADD WALL PERIMETER SURCHARGES"}
         Me.TOG_FEM3D_HIDE_LOADS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_HIDE_LOADS", .Text = "FEM3D HIDE LOADS"}
         Me.TOG_FEM3D_HIDE_FOUNDATIONS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_HIDE_FOUNDATIONS", .Text = "FEM3D HIDE FOUNDATIONS"}
@@ -1804,7 +1804,7 @@ Partial Class DeepMainElegant
         Me.TOG_ANCHOR3D_SHOW_INTERSECTED = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ANCHOR3D_SHOW_INTERSECTED", .Text = "ANCHOR3D SHOW INTERSECTED"}
         Me.TOG_ShowIntersectionCones = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ShowIntersectionCones", .Text = "ShowIntersectionCones"}
         Me.DRP_Anchor3D_QUICK = New Elegant.Ui.DropDown() With {.Name = "DRP_Anchor3D_QUICK", .Text = "Anchor3D QUICK"}
-        Me.PopupMenu123 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu123"}
+        Me.PopupMenu123 = New Elegant.Ui.PopupMenu()
         Me.Separator183AAA = New Elegant.Ui.Separator() With {.Name = "Separator183AAA"}
         Me.BTN_ANCH3D_SetAngles = New Elegant.Ui.Button() With {.Name = "BTN_ANCH3D_SetAngles", .Text = "ANCH3D SetAngles"}
         Me.BTN_ANCH3D_SetAngles_CurrentLevel = New Elegant.Ui.Button() With {.Name = "BTN_ANCH3D_SetAngles_CurrentLevel", .Text = "ANCH3D SetAngles CurrentLevel"}
@@ -1816,13 +1816,13 @@ Partial Class DeepMainElegant
         Me.Separator183NC = New Elegant.Ui.Separator() With {.Name = "Separator183NC"}
         Me.BTN_3D_NODES_MERGE_DELETE = New Elegant.Ui.Button() With {.Name = "BTN_3D_NODES_MERGE_DELETE", .Text = "3D NODES MERGE DELETE"}
         Me.DRP_HK_CODES = New Elegant.Ui.DropDown() With {.Name = "DRP_HK_CODES", .Text = "HK CODES"}
-        Me.PopupMenu124 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu124"}
+        Me.PopupMenu124 = New Elegant.Ui.PopupMenu()
         Me.BTN_HK_2020_GFM = New Elegant.Ui.Button() With {.Name = "BTN_HK_2020_GFM", .Text = "HK 2020 GFM"}
         Me.BTN_HK_2020_PFM = New Elegant.Ui.Button() With {.Name = "BTN_HK_2020_PFM", .Text = "HK 2020 PFM"}
         Me.Separator183PB = New Elegant.Ui.Separator() With {.Name = "Separator183PB"}
         Me.TOG_PILE_ABUT_MODE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_PILE_ABUT_MODE", .Text = "PILE ABUT MODE"}
         Me.DRP_RES_WATER3D = New Elegant.Ui.DropDown() With {.Name = "DRP_RES_WATER3D", .Text = "RES WATER3D"}
-        Me.PopupMenu125 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu125"}
+        Me.PopupMenu125 = New Elegant.Ui.PopupMenu()
         Me.TOG_RESFEM3_U_PressuresSteady = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_U_PressuresSteady", .Text = "RESFEM3 U PressuresSteady"}
         Me.TOG_RESFEM3_U_NoRES = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_U_NoRES", .Text = "RESFEM3 U NoRES"}
         Me.TOG_RESFEM3_U_Excess = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_U_Excess", .Text = "RESFEM3 U Excess"}
@@ -1831,15 +1831,15 @@ Partial Class DeepMainElegant
         Me.TOG_RESFEM3_FlowY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_FlowY", .Text = "RESFEM3 FlowY"}
         Me.TOG_RESFEM3_U_TotalHead = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_U_TotalHead", .Text = "RESFEM3 U TotalHead"}
         Me.SPLT_GIF_GENERATOR = New Elegant.Ui.SplitButton() With {.Name = "SPLT_GIF_GENERATOR", .Text = "GIF GENERATOR"}
-        Me.PopupMenu126 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu126"}
+        Me.PopupMenu126 = New Elegant.Ui.PopupMenu()
         Me.BTN_GIF_EXPORT = New Elegant.Ui.Button() With {.Name = "BTN_GIF_EXPORT", .Text = "GIF EXPORT"}
         Me.BTN_GIF_ExportMultDS = New Elegant.Ui.Button() With {.Name = "BTN_GIF_ExportMultDS", .Text = "GIF ExportMultDS"}
         Me.DRP_FEM3D_GIF = New Elegant.Ui.DropDown() With {.Name = "DRP_FEM3D_GIF", .Text = "FEM3D GIF"}
-        Me.PopupMenu127 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu127"}
+        Me.PopupMenu127 = New Elegant.Ui.PopupMenu()
         Me.BTN_FEM3D_ExportGIF = New Elegant.Ui.Button() With {.Name = "BTN_FEM3D_ExportGIF", .Text = "FEM3D ExportGIF"}
         Me.BTN_FEM3D_GIF_LAST_CLEAR = New Elegant.Ui.Button() With {.Name = "BTN_FEM3D_GIF_LAST_CLEAR", .Text = "FEM3D GIF LAST CLEAR"}
         Me.DRP_FEM3D_soilcutsection = New Elegant.Ui.DropDown() With {.Name = "DRP_FEM3D_soilcutsection", .Text = "FEM3D soilcutsection"}
-        Me.PopupMenu128 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu128"}
+        Me.PopupMenu128 = New Elegant.Ui.PopupMenu()
         Me.Separator183 = New Elegant.Ui.Separator() With {.Name = "Separator183"}
         Me.BTN_GEN_FEM3D_2D_SECTION = New Elegant.Ui.Button() With {.Name = "BTN_GEN_FEM3D_2D_SECTION", .Text = "GEN FEM3D 2D SECTION"}
         Me.TOG_FEM3D_Hide2Dsections = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_Hide2Dsections", .Text = "FEM3D Hide2Dsections"}
@@ -1857,7 +1857,7 @@ Partial Class DeepMainElegant
         Me.TOG_HDD_RES_Pallow = New Elegant.Ui.ToggleButton() With {.Name = "TOG_HDD_RES_Pallow", .Text = "HDD RES Pallow"}
         Me.Separator188 = New Elegant.Ui.Separator() With {.Name = "Separator188"}
         Me.DRP_DRAW_3D_ELEMENTS = New Elegant.Ui.DropDown() With {.Name = "DRP_DRAW_3D_ELEMENTS", .Text = "DRAW 3D ELEMENTS"}
-        Me.PopupMenu134 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu134"}
+        Me.PopupMenu134 = New Elegant.Ui.PopupMenu()
         Me.TOG_DRAW_3D_PINPILE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_3D_PINPILE", .Text = "DRAW 3D PINPILE"}
         Me.Separator189BB = New Elegant.Ui.Separator() With {.Name = "Separator189BB"}
         Me.BTN_DELETE_ALL_BRACKETS = New Elegant.Ui.Button() With {.Name = "BTN_DELETE_ALL_BRACKETS", .Text = "DELETE ALL BRACKETS"}
@@ -1869,9 +1869,9 @@ Partial Class DeepMainElegant
         Me.BTN_COLUMNS_QUICK_GEN = New Elegant.Ui.Button() With {.Name = "BTN_COLUMNS_QUICK_GEN", .Text = "COLUMNS QUICK GEN"}
         Me.Separator189 = New Elegant.Ui.Separator() With {.Name = "Separator189"}
         Me.TOG_GEN_DECK_BEAMS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_GEN_DECK_BEAMS", .Text = "GEN DECK BEAMS"}
-        Me.TimerGettingStarted = New System.Windows.Forms.Timer() With {.Name = "TimerGettingStarted"}
+        Me.TimerGettingStarted = New System.Windows.Forms.Timer()
         Me.DRP_SCODES_CALTRANS = New Elegant.Ui.DropDown() With {.Name = "DRP_SCODES_CALTRANS", .Text = "SCODES CALTRANS"}
-        Me.PopupMenu135 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu135"}
+        Me.PopupMenu135 = New Elegant.Ui.PopupMenu()
         Me.BTN_SCODES_GEN_CALTRANS_12b = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_CALTRANS_12b", .Text = "SCODES GEN CALTRANS 12b"}
         Me.BTN_SCODES_GEN_CALTRANS_12_MOD_B = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_CALTRANS_12_MOD_B", .Text = "SCODES GEN CALTRANS 12 MOD B"}
         Me.BTN_CALTRANS_2019_8TH = New Elegant.Ui.Button() With {.Name = "BTN_CALTRANS_2019_8TH", .Text = "CALTRANS 2019 8TH"}
@@ -1881,10 +1881,10 @@ Partial Class DeepMainElegant
         Me.TOG_FS_HYD_WalLEmbed = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FS_HYD_WalLEmbed", .Text = "FS HYD WalLEmbed"}
         Me.BTN_FS_ROT_ADVANCED = New Elegant.Ui.Button() With {.Name = "BTN_FS_ROT_ADVANCED", .Text = "FS ROT ADVANCED"}
         Me.BTN_INCL_PASS_FITTED_FROM_OTHER_DS = New Elegant.Ui.Button() With {.Name = "BTN_INCL_PASS_FITTED_FROM_OTHER_DS", .Text = "INCL PASS FITTED FROM OTHER DS"}
-        Me.TimerMutliThread = New System.Windows.Forms.Timer() With {.Name = "TimerMutliThread"}
-        Me.PopupMenu136 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu136"}
+        Me.TimerMutliThread = New System.Windows.Forms.Timer()
+        Me.PopupMenu136 = New Elegant.Ui.PopupMenu()
         Me.DRP_CAP_PLAN_REACT = New Elegant.Ui.DropDown() With {.Name = "DRP_CAP_PLAN_REACT", .Text = "CAP PLAN REACT"}
-        Me.PopupMenu137 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu137"}
+        Me.PopupMenu137 = New Elegant.Ui.PopupMenu()
         Me.TOG_CAP_PILE_R_NotVisib = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CAP_PILE_R_NotVisib", .Text = "CAP PILE R NotVisib"}
         Me.TOG_CAP_PILE_R_Total = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CAP_PILE_R_Total", .Text = "CAP PILE R Total"}
         Me.TOG_CAP_PILE_R_XY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CAP_PILE_R_XY", .Text = "CAP PILE R XY"}
@@ -1900,11 +1900,11 @@ Partial Class DeepMainElegant
         Me.SeparatorAnalysis = New Elegant.Ui.Separator() With {.Name = "SeparatorAnalysis"}
         Me.ButtonGroupMeshDeltaValue = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroupMeshDeltaValue"}
         Me.DropDown1 = New Elegant.Ui.DropDown() With {.Name = "DropDown1", .Text = "DropDown1"}
-        Me.ApplicationMenuRightPanePopupMenu1 = New Elegant.Ui.ApplicationMenuRightPanePopupMenu() With {.Name = "ApplicationMenuRightPanePopupMenu1"}
+        Me.ApplicationMenuRightPanePopupMenu1 = New Elegant.Ui.ApplicationMenuRightPanePopupMenu()
         Me.ButtonSaveAs_ = New Elegant.Ui.Button() With {.Name = "ButtonSaveAs_", .Text = "ButtonSaveAs"}
         Me.SaveAsVersion2007_ = New Elegant.Ui.Button() With {.Name = "SaveAsVersion2007_", .Text = "SaveAsVersion2007"}
         Me.SaveAsVersion2006_ = New Elegant.Ui.Button() With {.Name = "SaveAsVersion2006_", .Text = "SaveAsVersion2006"}
-        Me.ScreenTip1 = New Elegant.Ui.ScreenTip() With {.Name = "ScreenTip1"}
+        Me.ScreenTip1 = New Elegant.Ui.ScreenTip()
         Me.RibbonGroup2 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup2", .Text = "RibbonGroup2"}
         Me.BTN_ShowTransparent = New Elegant.Ui.ToggleButton() With {.Name = "BTN_ShowTransparent", .Text = "ShowTransparent"}
         Me.RBTN_SCODES_EDIT = New Elegant.Ui.SplitButton() With {.Name = "RBTN_SCODES_EDIT", .Text = "SCODES EDIT"}
@@ -1914,7 +1914,7 @@ Partial Class DeepMainElegant
         Me.RBTN_Results_STR = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_STR", .Text = "Results STR"}
         Me.RBTN_Results_WaterNet = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_WaterNet", .Text = "Results WaterNet"}
         Me.RBTN_Results_Wlineload = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Wlineload", .Text = "Results Wlineload"}
-        Me.SectionImages = New System.Windows.Forms.ImageList() With {.Name = "SectionImages"}
+        Me.SectionImages = New System.Windows.Forms.ImageList()
         Me.RibbonGroupDiagrams = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupDiagrams", .Text = "Diagrams"}
         Me.MNU_DIS_M_Gradient = New Elegant.Ui.Button() With {.Name = "MNU_DIS_M_Gradient", .Text = "DIS M Gradient"}
         Me.Panel9 = New System.Windows.Forms.Panel() With {.Name = "Panel9", .Location = New System.Drawing.Point(3, 3)}
@@ -1926,12 +1926,12 @@ Partial Class DeepMainElegant
         Me.TOG_RAT_COMB = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RAT_COMB", .Text = "RAT COMB"}
         Me.TOG_RAT_Moment = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RAT_Moment", .Text = "RAT Moment"}
         Me.TOG_RAT_Shear = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RAT_Shear", .Text = "RAT Shear"}
-        Me.ContextMenuExtenderProvider1 = New Elegant.Ui.ContextMenuExtenderProvider() With {.Name = "ContextMenuExtenderProvider1"}
-        Me.PopupMenu30 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu30"}
+        Me.ContextMenuExtenderProvider1 = New Elegant.Ui.ContextMenuExtenderProvider()
+        Me.PopupMenu30 = New Elegant.Ui.PopupMenu()
         Me.BTN_REP_Options = New Elegant.Ui.Button() With {.Name = "BTN_REP_Options", .Text = "REP Options"}
         Me.BTN_REP_PrintSummary = New Elegant.Ui.Button() With {.Name = "BTN_REP_PrintSummary", .Text = "REP PrintSummary"}
         Me.SPLT_Settlements = New Elegant.Ui.SplitButton() With {.Name = "SPLT_Settlements", .Text = "Settlements"}
-        Me.PopupMenu55 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu55"}
+        Me.PopupMenu55 = New Elegant.Ui.PopupMenu()
         Me.BTN_PerformBatchTestingWithSave = New Elegant.Ui.Button() With {.Name = "BTN_PerformBatchTestingWithSave", .Text = "PerformBatchTestingWithSave"}
         Me.BTN_BatchForm = New Elegant.Ui.Button() With {.Name = "BTN_BatchForm", .Text = "BatchForm"}
         Me.TOG_Zoom1to1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Zoom1to1", .Text = "Zoom1to1"}
@@ -1955,33 +1955,33 @@ Partial Class DeepMainElegant
         Me.TOG_SLP_RadiiWallBottom = New Elegant.Ui.Button() With {.Name = "TOG_SLP_RadiiWallBottom", .Text = "SLP RadiiWallBottom"}
         Me.RibbonGroup27 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup27", .Text = "RibbonGroup27"}
         Me.DRP_Supports = New Elegant.Ui.DropDown() With {.Name = "DRP_Supports", .Text = "Supports"}
-        Me.PopupMenu56 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu56"}
+        Me.PopupMenu56 = New Elegant.Ui.PopupMenu()
         Me.Separator43 = New Elegant.Ui.Separator() With {.Name = "Separator43"}
         Me.RibbonGroup31 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup31", .Text = "RibbonGroup31"}
         Me.DRP_Loads = New Elegant.Ui.DropDown() With {.Name = "DRP_Loads", .Text = "Loads"}
-        Me.PopupMenu57 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu57"}
+        Me.PopupMenu57 = New Elegant.Ui.PopupMenu()
         Me.TOG_PILERES_LOCAL_REACT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_PILERES_LOCAL_REACT", .Text = "PILERES LOCAL REACT"}
         Me.Separator191 = New Elegant.Ui.Separator() With {.Name = "Separator191"}
         Me.Separator192 = New Elegant.Ui.Separator() With {.Name = "Separator192"}
         Me.DRP_SCODES_USACE = New Elegant.Ui.DropDown() With {.Name = "DRP_SCODES_USACE", .Text = "SCODES USACE"}
-        Me.PopupMenu138 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu138"}
+        Me.PopupMenu138 = New Elegant.Ui.PopupMenu()
         Me.BTN_SCODE_USACE_EM1110_2_2104_TableE1 = New Elegant.Ui.Button() With {.Name = "BTN_SCODE_USACE_EM1110_2_2104_TableE1", .Text = "SCODE USACE EM1110 2 2104 TableE1"}
         Me.BTN_SCODE_USACE_EM1110_2_2104_TableE2 = New Elegant.Ui.Button() With {.Name = "BTN_SCODE_USACE_EM1110_2_2104_TableE2", .Text = "SCODE USACE EM1110 2 2104 TableE2"}
         Me.BTN_SCODE_USACE_EM1110_2_2104_TableE3 = New Elegant.Ui.Button() With {.Name = "BTN_SCODE_USACE_EM1110_2_2104_TableE3", .Text = "SCODE USACE EM1110 2 2104 TableE3"}
         Me.SPLT_AI_CHAT = New Elegant.Ui.SplitButton() With {.Name = "SPLT_AI_CHAT", .Text = "AI CHAT"}
-        Me.PopupMenu139 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu139"}
+        Me.PopupMenu139 = New Elegant.Ui.PopupMenu()
         Me.TOG_AI_CHAT_DO_NOT_START = New Elegant.Ui.ToggleButton() With {.Name = "TOG_AI_CHAT_DO_NOT_START", .Text = "AI CHAT DO NOT START"}
         Me.BTN_START_WIZ = New Elegant.Ui.Button() With {.Name = "BTN_START_WIZ", .Text = "START WIZ"}
         Me.BTN_AI_GenerateProblemCases = New Elegant.Ui.Button() With {.Name = "BTN_AI_GenerateProblemCases", .Text = "AI GenerateProblemCases"}
         Me.Separator193 = New Elegant.Ui.Separator() With {.Name = "Separator193"}
         Me.SPLT_CN_LoadCombs = New Elegant.Ui.SplitButton() With {.Name = "SPLT_CN_LoadCombs", .Text = "CN LoadCombs"}
-        Me.PopupMenu140 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu140"}
+        Me.PopupMenu140 = New Elegant.Ui.PopupMenu()
         Me.BTN_SCODES_GEN_CN3_2 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_CN3_2", .Text = "SCODES GEN CN3 2"}
         Me.BTN_SCODES_GEN_CN2_2 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_CN2_2", .Text = "SCODES GEN CN2 2"}
         Me.BTN_SCODES_GEN_CN1_2 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_CN1_2", .Text = "SCODES GEN CN1 2"}
         Me.BTN_SCODES_SWEDEN_EC7_1997 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_SWEDEN_EC7_1997", .Text = "SCODES SWEDEN EC7 1997"}
         Me.SPLT_CALIBRATION_AI = New Elegant.Ui.SplitButton() With {.Name = "SPLT_CALIBRATION_AI", .Text = "CALIBRATION AI"}
-        Me.PopupMenu141 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu141"}
+        Me.PopupMenu141 = New Elegant.Ui.PopupMenu()
         Me.BTN_CalibrationAnalysis = New Elegant.Ui.Button() With {.Name = "BTN_CalibrationAnalysis", .Text = "CalibrationAnalysis"}
         Me.btn_getstartedWiz2 = New Elegant.Ui.Button() With {.Name = "btn_getstartedWiz2", .Text = "getstartedWiz2"}
         Me.BTN_ExampleVideos = New Elegant.Ui.Button() With {.Name = "BTN_ExampleVideos", .Text = "ExampleVideos"}
@@ -2014,13 +2014,13 @@ Partial Class DeepMainElegant
         Me.CHK_UseLC = New Elegant.Ui.CheckBox() With {.Name = "CHK_UseLC", .Text = "UseLC"}
         Me.CBX_LoadCombs = New Elegant.Ui.ComboBox() With {.Name = "CBX_LoadCombs"}
         Me.Label3 = New Elegant.Ui.Label() With {.Name = "Label3", .Text = "Label3"}
-        Me.PopupMenu31 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu31"}
+        Me.PopupMenu31 = New Elegant.Ui.PopupMenu()
         Me.BTN_ShowLoadCombinations = New Elegant.Ui.Button() With {.Name = "BTN_ShowLoadCombinations", .Text = "ShowLoadCombinations"}
         Me.Separator23 = New Elegant.Ui.Separator() With {.Name = "Separator23"}
         Me.BTN_GenerateLCpermutations = New Elegant.Ui.Button() With {.Name = "BTN_GenerateLCpermutations", .Text = "GenerateLCpermutations"}
         Me.Separator24 = New Elegant.Ui.Separator() With {.Name = "Separator24"}
         Me.BTN_GenerateAllDS = New Elegant.Ui.Button() With {.Name = "BTN_GenerateAllDS", .Text = "GenerateAllDS"}
-        Me.PopupMenu32 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu32"}
+        Me.PopupMenu32 = New Elegant.Ui.PopupMenu()
         Me.BTN_STRC_US_ALLOW = New Elegant.Ui.Button() With {.Name = "BTN_STRC_US_ALLOW", .Text = "STRC US ALLOW"}
         Me.BTN_STRC_US_LRFD = New Elegant.Ui.Button() With {.Name = "BTN_STRC_US_LRFD", .Text = "STRC US LRFD"}
         Me.BTN_STRC_EUR = New Elegant.Ui.Button() With {.Name = "BTN_STRC_EUR", .Text = "STRC EUR"}
@@ -2050,7 +2050,7 @@ Partial Class DeepMainElegant
         Me.TOG_FEMprin_LoadAngle = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMprin_LoadAngle", .Text = "FEMprin LoadAngle"}
         Me.Separator187 = New Elegant.Ui.Separator() With {.Name = "Separator187"}
         Me.SPLT_EC7_2023 = New Elegant.Ui.SplitButton() With {.Name = "SPLT_EC7_2023", .Text = "EC7 2023"}
-        Me.PopupMenu129 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu129"}
+        Me.PopupMenu129 = New Elegant.Ui.PopupMenu()
         Me.BTN_SCODES_EC7_23_CC1 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_EC7_23_CC1", .Text = "SCODES EC7 23 CC1"}
         Me.BTN_SCODES_EC7_23_CC2 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_EC7_23_CC2", .Text = "SCODES EC7 23 CC2"}
         Me.BTN_SCODES_EC7_23_CC3 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_EC7_23_CC3", .Text = "SCODES EC7 23 CC3"}
@@ -2058,14 +2058,14 @@ Partial Class DeepMainElegant
         Me.TOG_FEM3D_HIDE_SOILZONES = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_HIDE_SOILZONES", .Text = "FEM3D HIDE SOILZONES"}
         Me.TOG_DRAW_Utility2D = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_Utility2D", .Text = "DRAW Utility2D"}
         Me.DRP_HYDFRAC_RES = New Elegant.Ui.DropDown() With {.Name = "DRP_HYDFRAC_RES", .Text = "HYDFRAC RES"}
-        Me.PopupMenu130 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu130"}
+        Me.PopupMenu130 = New Elegant.Ui.PopupMenu()
         Me.TOG_HDD_RES_Pmax = New Elegant.Ui.ToggleButton() With {.Name = "TOG_HDD_RES_Pmax", .Text = "HDD RES Pmax"}
         Me.TOG_HDD_RES_Ufluid = New Elegant.Ui.ToggleButton() With {.Name = "TOG_HDD_RES_Ufluid", .Text = "HDD RES Ufluid"}
         Me.BTN_HDD_Calc3D = New Elegant.Ui.Button() With {.Name = "BTN_HDD_Calc3D", .Text = "HDD Calc3D"}
         Me.Separator1888 = New Elegant.Ui.Separator() With {.Name = "Separator1888"}
         Me.BTN_HDD_CALCULATE_3D = New Elegant.Ui.Button() With {.Name = "BTN_HDD_CALCULATE_3D", .Text = "HDD CALCULATE 3D"}
         Me.SPLT_HDD_2D = New Elegant.Ui.SplitButton() With {.Name = "SPLT_HDD_2D", .Text = "HDD 2D"}
-        Me.PopupMenu131 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu131"}
+        Me.PopupMenu131 = New Elegant.Ui.PopupMenu()
         Me.BTN_HDD_OPTS_2D = New Elegant.Ui.Button() With {.Name = "BTN_HDD_OPTS_2D", .Text = "HDD OPTS 2D"}
         Me.BTN_HDD_CALC_2D = New Elegant.Ui.Button() With {.Name = "BTN_HDD_CALC_2D", .Text = "HDD CALC 2D"}
         Me.TOG_HDD_RES_PullThrust = New Elegant.Ui.ToggleButton() With {.Name = "TOG_HDD_RES_PullThrust", .Text = "HDD RES PullThrust"}
@@ -2076,11 +2076,11 @@ Partial Class DeepMainElegant
         Me.BTN_SOE_AI_OPTS = New Elegant.Ui.RibbonTabPage() With {.Name = "BTN_SOE_AI_OPTS", .Text = "SOE AI OPTS"}
         Me.RibbonGroup34_AI_OPTS = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup34_AI_OPTS", .Text = "34 AI OPTS"}
         Me.SPLIT_AI_EXC = New Elegant.Ui.SplitButton() With {.Name = "SPLIT_AI_EXC", .Text = "SPLIT AI EXC"}
-        Me.PopupMenu132 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu132"}
+        Me.PopupMenu132 = New Elegant.Ui.PopupMenu()
         Me.BTN_AI_SOE_CALC = New Elegant.Ui.Button() With {.Name = "BTN_AI_SOE_CALC", .Text = "AI SOE CALC"}
         Me.BTN_AI_SOE_OPTS = New Elegant.Ui.Button() With {.Name = "BTN_AI_SOE_OPTS", .Text = "AI SOE OPTS"}
         Me.DRP_HDD_STRESS_CHECKS = New Elegant.Ui.DropDown() With {.Name = "DRP_HDD_STRESS_CHECKS", .Text = "HDD STRESS CHECKS"}
-        Me.PopupMenu133 = New Elegant.Ui.PopupMenu() With {.Name = "PopupMenu133"}
+        Me.PopupMenu133 = New Elegant.Ui.PopupMenu()
         Me.TOG_HDD_STR_NONE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_HDD_STR_NONE", .Text = "HDD STR NONE"}
         Me.TOG_HDD_STR_MAX = New Elegant.Ui.ToggleButton() With {.Name = "TOG_HDD_STR_MAX", .Text = "HDD STR MAX"}
         Me.LST_Sections = New System.Windows.Forms.ListView() With {.Name = "LST_Sections", .Location = New System.Drawing.Point(3, 3)}

@@ -96,7 +96,7 @@ Partial Public Class FRM_CPT
             If index >= 0 Then
                 ' Uses the water unit weight of the first stage of the first design section. If
                 ' that section is missing, this throws and the error is shown below.
-                MyCPT(index).ProcessProperties(Project3D.GeneralInfo, Project3D.DesignSections.Item(0).Staging(0).Water.g)
+                MyCPT(index).ProcessProperties(Project3D.GeneralInfo, Project3D.DesignSections(0).Staging(0).Water.g)
                 UpdateCPTform(MyCPT(index))
             End If
         Catch ex As Exception

@@ -410,9 +410,9 @@ Partial Public Class FRM_ModSupport
             ' For a wall using UseRT_Wall, the X limits depend on elevation and are recomputed at
             ' the entered Z, overwriting MyXmin and MyXmax before the range test.
             If MySP.WallIndex >= 0 Then
-                If Project3D.DesignSections.Item(nSectionCur).Staging.Item(MySP.WallIndex).MyWall.UseRT_Wall Then
+                If Project3D.DesignSections(nSectionCur).Staging.Item(MySP.WallIndex).MyWall.UseRT_Wall Then
                     'We have to do a discretization of RT
-                    Dim RT As MOD_RT_WALL.RT_Wall = Project3D.DesignSections.Item(nSectionCur).RT_Wal(MySP.WallIndex)
+                    Dim RT As MOD_RT_WALL.RT_Wall = Project3D.DesignSections(nSectionCur).RT_Wal(MySP.WallIndex)
                     MOD_RT_WALL.Find_RT_Xlimits_AtEL(RT, ThisZ, MyXmin, MyXmax)
                 End If
             End If
@@ -468,7 +468,7 @@ Partial Public Class FRM_ModSupport
             Dim l As Integer
             ' English units use 5 ft (tieback) and 10 ft (strut); otherwise 1.5 m and 3 m. For
             ' example, a metric tieback at 1.2 m prompts, and Yes puts 1.5 in the box.
-            If Project3D.DesignSections.Item(nSectionCur).MyInfo.UnitSystem = UnitSystemEnum.UST_English Then
+            If Project3D.DesignSections(nSectionCur).MyInfo.UnitSystem = UnitSystemEnum.UST_English Then
                 If S < 5 And CBX_SupportType.SelectedIndex = 0 Then
                     sHL = "NOTE: Typical tieback spacing >= 5 ft " & vbNewLine
                     sHL = sHL & "Do you want to use 5 ft?"

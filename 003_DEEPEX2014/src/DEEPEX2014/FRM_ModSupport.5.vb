@@ -40,7 +40,7 @@ Partial Public Class FRM_ModSupport
                         ' loop adds nothing.
                         upperbound = Project3D.Struts.GetUpperBound(0)
                         For i = 0 To upperbound
-                            CBX_Index.Items.Add(Project3D.Struts.Item(i).Name)
+                            CBX_Index.Items.Add(Project3D.Struts(i).Name)
                         Next
                     Case 2 'Timber
                         upperbound = Project3D.TimberStrutSections.Count - 1
@@ -151,7 +151,7 @@ Partial Public Class FRM_ModSupport
                     Case 0
                         upperbound = Project3D.Struts.GetUpperBound(0)
                         For i = 0 To upperbound
-                            CBX_Index.Items.Add(Project3D.Struts.Item(i).Name)
+                            CBX_Index.Items.Add(Project3D.Struts(i).Name)
                         Next
 
                     Case 2
@@ -319,7 +319,7 @@ Partial Public Class FRM_ModSupport
                 Dim i As Integer
                 Dim UpperBound As Integer = Project3D.Slabs.GetUpperBound(0)
                 For i = 0 To UpperBound
-                    CBX_Index.Items.Add(Project3D.Slabs.Item(i).Name)
+                    CBX_Index.Items.Add(Project3D.Slabs(i).Name)
                 Next
                 If MySPIndex <= UpperBound Then CBX_Index.SelectedIndex = MySPIndex Else CBX_Index.SelectedIndex = 0
                 ' The thermal group stays enabled for slabs, because nothing later in this branch

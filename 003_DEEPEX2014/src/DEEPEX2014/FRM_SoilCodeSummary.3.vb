@@ -44,12 +44,12 @@ Partial Public Class FRM_SoilCodeSummary
                 Catch ex As Exception
 
                 End Try
-                DGV1.Item(2, SR(i)).Value = SoilCodes.Item(SCM).Name
-                DGV1.Item(3, SR(i)).Value = SoilCodes.Item(SCM).S(SCMC).Name
+                DGV1.Item(2, SR(i)).Value = SoilCodes(SCM).Name
+                DGV1.Item(3, SR(i)).Value = SoilCodes(SCM).S(SCMC).Name
             Next
 
             Try
-                UpdateCaseGrid(SoilCodes.Item(SCM).S(SCMC))
+                UpdateCaseGrid(SoilCodes(SCM).S(SCMC))
             Catch ex As Exception
 
             End Try

@@ -289,18 +289,18 @@ Partial Public Class FRM_Struts
                     Dim NS As Integer = LST_Struts.SelectedIndex
                     ' The test is against Project3D.Struts, not the working copy in MyST1, so the
                     ' prompt appears only when the analysed strut is not already a beam.
-                    If Project3D.Struts.Item(NS).BM.Type <> 0 Then
+                    If Project3D.Struts(NS).BM.Type <> 0 Then
                         Dim MyRisposta As Boolean = MSG_ResetCalculation(IsCalculated)
 
                         ' On Cancel the previous radio button is checked again and the handler
                         ' leaves before MyST1 is touched.
                         If MyRisposta = False Then
 
-                            If Project3D.Struts.Item(NS).BM.Type = 1 Then
+                            If Project3D.Struts(NS).BM.Type = 1 Then
                                 RB_IsPipe.Checked = True
                             End If
 
-                            If Project3D.Struts.Item(NS).BM.IsCustom Then RB_IsCustom.Checked = True
+                            If Project3D.Struts(NS).BM.IsCustom Then RB_IsCustom.Checked = True
                             Exit Sub
                         Else
                             IsCalculated = False
@@ -350,23 +350,23 @@ Partial Public Class FRM_Struts
                 If IsCalculated Then
                     Dim NS As Integer = LST_Struts.SelectedIndex
                     ' Same pattern as the beam handler, but for type 1.
-                    If Project3D.Struts.Item(NS).BM.Type <> 1 Then
+                    If Project3D.Struts(NS).BM.Type <> 1 Then
                         Dim MyRisposta As Boolean = MSG_ResetCalculation(IsCalculated)
 
                         If MyRisposta = False Then
 
-                            If Project3D.Struts.Item(NS).BM.Type = 0 Then
+                            If Project3D.Struts(NS).BM.Type = 0 Then
                                 RB_IsBeam.Checked = True
                             End If
 
-                            If Project3D.Struts.Item(NS).BM.IsCustom Then RB_IsCustom.Checked = True
+                            If Project3D.Struts(NS).BM.IsCustom Then RB_IsCustom.Checked = True
                             Exit Sub
                         Else
                             IsCalculated = False
                             For NST As Integer = 0 To LST_Struts.Items.Count - 1
                             Next
 
-                            If Project3D.Struts.Item(NS).BM.Type = 0 Or Project3D.Struts.Item(NS).BM.Type = 1 Then
+                            If Project3D.Struts(NS).BM.Type = 0 Or Project3D.Struts(NS).BM.Type = 1 Then
                                 PipeSectionEnter(CBX_Pipe.Text, True)
                                 UpdateMyPipeProp(TXT_D.Text, TXT_Tw.Text)
                                 LST_Struts.Items(nn) = MyST1(nn).Name
@@ -503,17 +503,17 @@ Partial Public Class FRM_Struts
                 Dim nn As Integer = LST_Struts.SelectedIndex
                 If IsCalculated Then
                     Dim NS As Integer = LST_Struts.SelectedIndex
-                    If Project3D.Struts.Item(NS).BM.IsCustom <> True Then
+                    If Project3D.Struts(NS).BM.IsCustom <> True Then
                         Dim MyRisposta As Boolean = MSG_ResetCalculation(IsCalculated)
 
                         ' Declining restores the beam or pipe button and exits with IsCustom
                         ' unchanged.
                         If MyRisposta = False Then
 
-                            If Project3D.Struts.Item(NS).BM.Type = 0 Then
+                            If Project3D.Struts(NS).BM.Type = 0 Then
                                 RB_IsBeam.Checked = True
                             End If
-                            If Project3D.Struts.Item(NS).BM.Type = 1 Then
+                            If Project3D.Struts(NS).BM.Type = 1 Then
                                 RB_IsPipe.Checked = True
                             End If
 

@@ -157,7 +157,7 @@ Partial Public Class FRM_Struts
 
         ' With no selection (-1), the first strut receives the section.
         Strut1 = Math.Max(Strut1, 0)
-        MyST1(Strut1).BM.Type = MOD_Struts.Section_Type.Structural_pipe
+        MyST1(Strut1).BM.Type = MOD_ConcreteSections.section_Type.Structural_pipe
         MyST1(Strut1).BM.IsCustom = False
         MyST1(Strut1).BM.D = D
         MyST1(Strut1).BM.tP = Tp
@@ -205,7 +205,7 @@ Partial Public Class FRM_Struts
         Dim Sgl1 As Double = MyST1(Strut1).BM.E
 
         ' Unit conversion is skipped only for SI_KN projects whose weight rounds to zero.
-        If Not (Project3D.GeneralInfo.UnitSystem = MOD_UnitConversions.UnitSystem.SI_KN AndAlso Math.Round(MyST1(Strut1).BM.W, C.rW) = 0.0) Then
+        If Not (Project3D.GeneralInfo.UnitSystem = MOD_3D_Project.UnitSystem.SI_KN AndAlso Math.Round(MyST1(Strut1).BM.W, C.rW) = 0.0) Then
             ModifyUnits_SteelStrut(MyST1(Strut1), C, True)
         End If
 
@@ -237,7 +237,7 @@ Partial Public Class FRM_Struts
     Public Sub UpdateMyPipeProp(D1 As Double, T1 As Double)
         Dim strut1 As Integer = LST_Struts.SelectedIndex
 
-        MyST1(strut1).BM.Type = MOD_Struts.Section_Type.Structural_pipe
+        MyST1(strut1).BM.Type = MOD_ConcreteSections.section_Type.Structural_pipe
         MyST1(strut1).BM.IsCustom = False
         MyST1(strut1).BM.D = D1
         MyST1(strut1).BM.tP = T1

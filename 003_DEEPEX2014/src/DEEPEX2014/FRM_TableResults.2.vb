@@ -487,11 +487,11 @@ L0:
     Private Sub BTN_COPY_DGR_SUPELEM_Click(sender As Object, e As EventArgs) Handles BTN_COPY_DGR_SUPELEM.Click
         ' Copies DGV_SUPELEMENT through the shared helper, not through the right-click menu, so it
         ' does not depend on any Tag.
-        Call CopyDataGridToClipBoard(DGV_SUPELEMENT)
+        Call CopyDataGridToClipBoard1(DGV_SUPELEMENT)
     End Sub
 
     Private Sub BTN_COPY_ENV_Click(sender As Object, e As EventArgs) Handles BTN_COPY_ENV.Click
-        Call CopyDataGridToClipBoard(DGV_ENV_CUSTOM)
+        Call CopyDataGridToClipBoard1(DGV_ENV_CUSTOM)
 
     End Sub
 

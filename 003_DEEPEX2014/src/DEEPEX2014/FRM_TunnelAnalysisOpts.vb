@@ -37,11 +37,11 @@ Public Class FRM_TunnelAnalysisOpts
         Me.Hide()
     End Sub
     Public Sub LoadOptions()
-        Me.CHK_uniformStress.Checked = MOD_3D_Project.Project3D.DesignSections.Item(ModMain.nDesignSection).NLtunnelOptions.uniformStress
-        Me.CHK_AllowStressRelease.Checked = MOD_3D_Project.Project3D.DesignSections.Item(ModMain.nDesignSection).NLtunnelOptions.allowStressRelaxation
+        Me.CHK_uniformStress.Checked = MOD_3D_Project.Project3D.DesignSections(ModMain.nDesignSection).NLtunnelOptions.uniformStress
+        Me.CHK_AllowStressRelease.Checked = MOD_3D_Project.Project3D.DesignSections(ModMain.nDesignSection).NLtunnelOptions.allowStressRelaxation
         ' Stored values are fractions and the boxes show percent, e.g. 0.25 is shown as 25.
-        Me.TXT_tangFactor.Text = MOD_3D_Project.Project3D.DesignSections.Item(ModMain.nDesignSection).NLtunnelOptions.TangentSpringFactor * 100
-        Me.TXT_tensionPerc.Text = MOD_3D_Project.Project3D.DesignSections.Item(ModMain.nDesignSection).NLtunnelOptions.TensionStrengthPercentage * 100
+        Me.TXT_tangFactor.Text = MOD_3D_Project.Project3D.DesignSections(ModMain.nDesignSection).NLtunnelOptions.TangentSpringFactor * 100
+        Me.TXT_tensionPerc.Text = MOD_3D_Project.Project3D.DesignSections(ModMain.nDesignSection).NLtunnelOptions.TensionStrengthPercentage * 100
         If Me.CHK_AllowStressRelease.Checked = True Then
             Pnl_relaxation.Visible = True
         Else
@@ -51,12 +51,12 @@ Public Class FRM_TunnelAnalysisOpts
     End Sub
 
     Public Sub ParseOptions()
-        MOD_3D_Project.Project3D.DesignSections.Item(ModMain.nDesignSection).NLtunnelOptions.uniformStress = Me.CHK_uniformStress.Checked
-        MOD_3D_Project.Project3D.DesignSections.Item(ModMain.nDesignSection).NLtunnelOptions.allowStressRelaxation = Me.CHK_AllowStressRelease.Checked
+        MOD_3D_Project.Project3D.DesignSections(ModMain.nDesignSection).NLtunnelOptions.uniformStress = Me.CHK_uniformStress.Checked
+        MOD_3D_Project.Project3D.DesignSections(ModMain.nDesignSection).NLtunnelOptions.allowStressRelaxation = Me.CHK_AllowStressRelease.Checked
         ' Reverses the load scaling: "25" is stored as 0.25.
-        MOD_3D_Project.Project3D.DesignSections.Item(ModMain.nDesignSection).NLtunnelOptions.TangentSpringFactor = Me.TXT_tangFactor.Text / 100
+        MOD_3D_Project.Project3D.DesignSections(ModMain.nDesignSection).NLtunnelOptions.TangentSpringFactor = Me.TXT_tangFactor.Text / 100
         ' The tension value is saved even while its panel is hidden.
-        MOD_3D_Project.Project3D.DesignSections.Item(ModMain.nDesignSection).NLtunnelOptions.TensionStrengthPercentage = Me.TXT_tensionPerc.Text / 100
+        MOD_3D_Project.Project3D.DesignSections(ModMain.nDesignSection).NLtunnelOptions.TensionStrengthPercentage = Me.TXT_tensionPerc.Text / 100
 
     End Sub
 

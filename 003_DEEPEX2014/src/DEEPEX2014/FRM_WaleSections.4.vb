@@ -134,11 +134,11 @@ Partial Public Class FRM_WaleSections
 
         ' With no wale selected, the value is dropped rather than written.
         If i >= 0 Then
-            If Project3D.DesignSections.Item(0).MyInfo.UnitSystem = US.SI Then
+            If Project3D.DesignSections(0).MyInfo.UnitSystem = US.SI Then
                 WS(i).SL.Fc = myFC
                 WS(i).SL.E = Math.Round(ConcreteE(WS(i).SL.Fc), 0)
             End If
-            If Project3D.DesignSections.Item(0).MyInfo.UnitSystem = US.USC Then
+            If Project3D.DesignSections(0).MyInfo.UnitSystem = US.USC Then
                 WS(i).SL.Fc = myFC
                 ' In US units ConcreteE is given Fc × 0.145 and its result is divided by 0.145.
                 ' For example, Fc = 4 calls ConcreteE(0.58), and E = ConcreteE(0.58) / 0.145,
@@ -192,11 +192,11 @@ Partial Public Class FRM_WaleSections
         If i >= 0 Then
             Try
                 myFC = CBX_Fc.SelectedItem
-                If Project3D.DesignSections.Item(0).MyInfo.UnitSystem = US.SI Then
+                If Project3D.DesignSections(0).MyInfo.UnitSystem = US.SI Then
                     WS(j).SL.Fc = myFC
                     WS(j).SL.E = Math.Round(ConcreteE(WS(j).SL.Fc), 0)
                 End If
-                If Project3D.DesignSections.Item(0).MyInfo.UnitSystem = US.USC Then
+                If Project3D.DesignSections(0).MyInfo.UnitSystem = US.USC Then
                     WS(j).SL.Fc = myFC
                     WS(j).SL.E = Math.Round(ConcreteE(WS(j).SL.Fc * (0.145)) / (0.145), 0)
                 End If
@@ -424,7 +424,7 @@ Partial Public Class FRM_WaleSections
             WS(j).SL.Rv = RebarFrom(Rebars, myItem)
             ' In US units the bar area from the rebar table is scaled by UnitConvert(1).A and
             ' rounded to UnitConvert(1).rA digits before display.
-            If Project3D.DesignSections.Item(0).MyInfo.UnitSystem = US.USC Then
+            If Project3D.DesignSections(0).MyInfo.UnitSystem = US.USC Then
                 WS(j).SL.Rv.Ast *= UnitConvert(1).A
                 WS(j).SL.Rv.Ast = Math.Round(WS(j).SL.Rv.Ast, UnitConvert(1).rA)
             End If

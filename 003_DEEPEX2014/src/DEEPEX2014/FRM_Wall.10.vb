@@ -10,6 +10,11 @@ Partial Public Class FRM_Wall
     Public Const WALL_TYPE_SecantPile_Steel_Pipes_Filled As Integer = 10
     Public Const WALL_TYPE_SecantPile_UnreinforcedConcrete As Integer = 11
     Public Const WALL_TYPE_SecantPile_Steel_DoubleChannels As Integer = 12
+    ' Wall class codes past FRM_linings' 0-39, as the layout code of this form uses them.
+    Public Const WALL_TYPE_SP_RECT As Integer = 40
+    Public Const WALL_TYPE_VinylSheetPile As Integer = 41
+    Public Const WALL_TYPE_SP_TIMBER_RECT As Integer = 42
+    Public Const WALL_TYPE_CORRUGATED_SHEET As Integer = 43
 #End Region
 
     Private Sub DGR_CellValidated(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DGR1.CellValidated

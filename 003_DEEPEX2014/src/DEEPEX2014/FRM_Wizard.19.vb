@@ -25,7 +25,7 @@ Partial Public Class FRM_Wizard
         Dim XWall As Double = DS.Staging(0).MyWall.X
         ' The deadman-side surface starts at the far face of the wall section, at wall X plus the
         ' section width.
-        Dim XDeadMan As Double = DS.Staging(0).MyWall.X + P3.WallSections.Item(DS.Staging(0).MyWall.MyWallIndex).GetSectionWidth()
+        Dim XDeadMan As Double = DS.Staging(0).MyWall.X + P3.WallSections(DS.Staging(0).MyWall.MyWallIndex).GetSectionWidth()
 
         Try
             nStages = 4

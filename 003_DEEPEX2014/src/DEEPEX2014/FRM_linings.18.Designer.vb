@@ -6,7 +6,7 @@ Partial Class FRM_linings
     <System.Diagnostics.DebuggerStepThrough()>
     Private Sub InitializeComponentPart8()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FRM_linings))
-        Me.Label140.TabIndex = Global.DEEPEX2014.FRM_linings.WALL_TYPE_Combined_DoubleBeam
+        Me.Label140.TabIndex = Global.DEEPEX2014.MOD_WallTypeCodes.WALL_TYPE_Combined_DoubleBeam
         Me.Label140.Text = "b"
         Me.Label140.TextAlign = System.Drawing.ContentAlignment.TopRight
         '

@@ -48,6 +48,11 @@ Partial Public Class FRM_linings
     Friend WithEvents CNTM_AddRow As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents AddRowToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Private GetValues As Boolean
+#End Region
+End Class
+
+' The wall-type codes, in a module so every class of the program (FRM_Wall too) reads them unqualified.
+Public Module MOD_WallTypeCodes
 
     ''' <summary>
     ''' Wall-type codes. They run 0 to 39 with no gaps or repeats, so anything sized from them needs
@@ -161,6 +166,10 @@ Partial Public Class FRM_linings
     ''' reused.
     ''' </summary>
     Public Const WALL_TYPE_TIMBERSHEET As Integer = 39
+End Module
+
+Partial Public Class FRM_linings
+#Region "Global Variables"
 
 
     Private nSectionCur As Integer

@@ -13,20 +13,42 @@ End Module
 Partial Module MOD_3D_Project
     Public Enum enumUnitSystem
         English = 1
-        Metric = 0
+        Metric = 2
+        kSI = 1
+        KPA_metres = 1
+        TSF_feet = 1
+        PSI_feet = 1
+        KSF_feet = 1
+        KPA_feet = 1
+        US = 1
+        Englishfeet_kips_sec = 1
+        SI_kN_m = 2
     End Enum
     Public Enum e3DUnitSystem
         uS_English = 1
     End Enum
-    Public Enum UnitSystem
-        Metric = 0
-        English = 1
-    End Enum
     Public Enum ENUM_3D_UnitSystem
-        SI = 0
+        SI = 2
     End Enum
     Public Enum EnuInputUnitsSystem
         FPS = 1
+    End Enum
+End Module
+Partial Module MOD_3D_Project
+    Public Enum UnitSystem
+        SI_KN = 2
+        Metric = 2
+        English = 1
+        Orthogonal = 1
+        US_FEET = 1
+        SI = 2
+        Imperial = 1
+        British = 1
+        MSUS = 1
+        _ft_inch_pound__Feet__Pounds__Fahrenheit1_ = 1
+        US = 1
+        US_Customary = 1
+        US_Metric = 2
     End Enum
 End Module
 End Namespace

@@ -4,6 +4,11 @@ Partial Module MOD_Concrete
     Public Enum ElementType
         Beam
         Column
+        MemberPipe
+        H
+        I
+        U
+        Circular
     End Enum
 End Module
 End Namespace

@@ -29,7 +29,7 @@ Partial Module MOD_ConcreteSections
         Public Enum ConcreteSectionType
             MultipleLines
         End Enum
-        Public Enum cType
+        Public Enum [cType]
             rectangular
             Tsection
             Lsection
@@ -43,20 +43,41 @@ Partial Module MOD_ConcreteSections
     End Class
 End Module
 Partial Module MOD_ConcreteSections
-    Public Enum section_Type
-        CircularHollow
-    End Enum
     Public Enum EnumConcreteSectionTypes
         RECTANGULAR
     End Enum
     Public Enum CrossSectionType
         CIRCULAR
     End Enum
+End Module
+Partial Module MOD_ConcreteSections
     Public Enum SectionType
+        Section_HD
         Circle_with_wall
         Circle_Hollow
         Arch
         ParapetBoxMultiLayer
+        FreeForm
+        CircularRC
+        HELICAL
+        CONCRETE
+        STEEL
+        PIPESTEEL
+        COMPOSITESTEEL
+        rectangular
+        Circular
+        Channel
+        H_Section
+        Pipe
+        Generic
+    End Enum
+End Module
+Partial Module MOD_ConcreteSections
+    Public Enum section_Type
+        Structural_pipe
+        CircularHollow
+        Timber
+        rectangle
     End Enum
 End Module
 End Namespace

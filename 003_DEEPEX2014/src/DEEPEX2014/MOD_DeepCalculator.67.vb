@@ -51,7 +51,7 @@ Partial Module MOD_DeepCalculator
             MyW.SpLI(MyI).LayerIndex(MyN) = 1
             MyW.SpLJ(MyI).LayerIndex(MyN) = 1
 
-            If MySoils(MyB.MyLayers(1).LayerIndx).SoilType = MODSoils.MODSoils.InputMethodEnum.Undrained_Su Then
+            If MySoils(MyB.MyLayers(1).LayerIndx).SoilType = MODsoils.InputMethodEnum.Undrained_Su Then
               MyW.SpLI(MyI).InitialUndrained(MyN) = MySoils(MyB.MyLayers(1).LayerIndx).IsUndrained
               MyW.SpLJ(MyI).InitialUndrained(MyN) = MySoils(MyB.MyLayers(1).LayerIndx).IsUndrained
             Else
@@ -88,9 +88,9 @@ Partial Module MOD_DeepCalculator
             End If
 
 
-            If MySoils(MyB.MyLayers(1).LayerIndx).SoilType = MODSoils.MODSoils.InputMethodEnum.Undrained_Su Then
-              MyW.SpLI(MyI).SoilType(MyN) = MODSoils.MODSoils.InputMethodEnum.Undrained_Su
-              MyW.SpLJ(MyI).SoilType(MyN) = MODSoils.MODSoils.InputMethodEnum.Undrained_Su
+            If MySoils(MyB.MyLayers(1).LayerIndx).SoilType = MODsoils.InputMethodEnum.Undrained_Su Then
+              MyW.SpLI(MyI).SoilType(MyN) = MODsoils.InputMethodEnum.Undrained_Su
+              MyW.SpLJ(MyI).SoilType(MyN) = MODsoils.InputMethodEnum.Undrained_Su
 
               '    soilcode
               Select Case MyST(MyN).UndrainedAnalysis
@@ -128,7 +128,7 @@ Partial Module MOD_DeepCalculator
             ' This runs after the code factors and the undrained rules. It is the last step
             ' applied to Fr_New and c_new before they are stored. It uses the left vertical stress
             ' at this node and stage.
-            If MySoils(MyB.MyLayers(1).LayerIndx).SoilType = MODSoils.MODSoils.InputMethodEnum.HoekBrown Then
+            If MySoils(MyB.MyLayers(1).LayerIndx).SoilType = MODsoils.InputMethodEnum.HoekBrown Then
               If MySoils(MyB.MyLayers(1).LayerIndx).RockStrengthModel > MOD_HoekBrown.HoekBrownConverter.RockStrengthModelEnum.none Then
                 HoekBrownConverter.SetFrictionAndCohesion(MySoils(MyB.MyLayers(1).LayerIndx),
                                                             MyW.SvL(MyI, MyN),
@@ -195,7 +195,7 @@ Partial Module MOD_DeepCalculator
           'check mylayer
           I = Math.Min(I, MyNLayers)
 
-          If MySoils(MyB.MyLayers(I).LayerIndx).SoilType = MODSoils.MODSoils.InputMethodEnum.Undrained_Su Then
+          If MySoils(MyB.MyLayers(I).LayerIndx).SoilType = MODsoils.InputMethodEnum.Undrained_Su Then
             MyW.SpLJ(MyI).InitialUndrained(MyN) = MySoils(MyB.MyLayers(I).LayerIndx).IsUndrained
           End If
 
@@ -225,8 +225,8 @@ Partial Module MOD_DeepCalculator
           End If
           'Undrained values overrprint
 
-          If MySoils(MyB.MyLayers(I).LayerIndx).SoilType = MODSoils.MODSoils.InputMethodEnum.Undrained_Su Then
-            MyW.SpLJ(MyI).SoilType(MyN) = MODSoils.MODSoils.InputMethodEnum.Undrained_Su
+          If MySoils(MyB.MyLayers(I).LayerIndx).SoilType = MODsoils.InputMethodEnum.Undrained_Su Then
+            MyW.SpLJ(MyI).SoilType(MyN) = MODsoils.InputMethodEnum.Undrained_Su
             Select Case MyST(MyN).UndrainedAnalysis
               Case 0 'no
                 c_new = c_new / k2
@@ -251,7 +251,7 @@ Partial Module MOD_DeepCalculator
             c_new = c_new / k2
           End If
 
-          If MySoils(MyB.MyLayers(I).LayerIndx).SoilType = MODSoils.MODSoils.InputMethodEnum.HoekBrown Then
+          If MySoils(MyB.MyLayers(I).LayerIndx).SoilType = MODsoils.InputMethodEnum.HoekBrown Then
             If MySoils(MyB.MyLayers(I).LayerIndx).RockStrengthModel > MOD_HoekBrown.HoekBrownConverter.RockStrengthModelEnum.none Then
               HoekBrownConverter.SetFrictionAndCohesion(MySoils(MyB.MyLayers(I).LayerIndx),
                                                           MyW.SvL(MyI, MyN),
@@ -325,8 +325,8 @@ Partial Module MOD_DeepCalculator
 
           'Undrained values overrprint
 
-          If MySoils(MyB.MyLayers(I).LayerIndx).SoilType = MODSoils.MODSoils.InputMethodEnum.Undrained_Su Then
-            MyW.SpLI(MyI).SoilType(MyN) = MODSoils.MODSoils.InputMethodEnum.Undrained_Su
+          If MySoils(MyB.MyLayers(I).LayerIndx).SoilType = MODsoils.InputMethodEnum.Undrained_Su Then
+            MyW.SpLI(MyI).SoilType(MyN) = MODsoils.InputMethodEnum.Undrained_Su
             Select Case MyST(MyN).UndrainedAnalysis
               Case 0 'no
                 c_new = c_new / k2
@@ -349,7 +349,7 @@ Partial Module MOD_DeepCalculator
             c_new = c_new / k2
           End If
 
-          If MySoils(MyB.MyLayers(I).LayerIndx).SoilType = MODSoils.MODSoils.InputMethodEnum.HoekBrown Then
+          If MySoils(MyB.MyLayers(I).LayerIndx).SoilType = MODsoils.InputMethodEnum.HoekBrown Then
             If MySoils(MyB.MyLayers(I).LayerIndx).RockStrengthModel > MOD_HoekBrown.HoekBrownConverter.RockStrengthModelEnum.none Then
               HoekBrownConverter.SetFrictionAndCohesion(MySoils(MyB.MyLayers(I).LayerIndx),
                                                           MyW.SvL(MyI, MyN),

@@ -10,6 +10,11 @@ Partial Module MOD_DeepCommandCenter
             Item_Tieback
             Item_Strut
             Item_Raker
+            Item_WallReinforcementRightSide
+            Item_WallReinforcementLeftSide
+            Item_WallRebarSize
+            Item_WallRebarNumbers
+            Item_SelectAllItems
         End Enum
     End Class
 End Module

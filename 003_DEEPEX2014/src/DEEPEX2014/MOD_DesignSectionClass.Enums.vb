@@ -27,9 +27,14 @@ Partial Module MOD_DesignSectionClass
         Calibrate_USING_mTYPE
         Using_KatoKoRatio
     End Enum
+End Module
+Partial Module MOD_DesignSectionClass
     Public Enum SHAPE
         Circular
         Rectangular
+        Tapered
+        Circle
+        enumShape
     End Enum
 End Module
 End Namespace

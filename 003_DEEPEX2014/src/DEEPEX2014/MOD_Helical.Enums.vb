@@ -9,6 +9,9 @@ Partial Module MOD_Helical
         End Enum
         Public Enum SectionTypes
             Circle
+            PipePile
+            SolidSquare
+            HollowSquare
         End Enum
     End Class
 End Module

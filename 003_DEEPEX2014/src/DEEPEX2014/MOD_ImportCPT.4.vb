@@ -635,7 +635,7 @@ L0:
                 tArray(nVal) = Samples(i).MeanPhi
                 ' With UndrainedState above 0, undrained samples are stored as phi 0 and stay in
                 ' the array passed to the average.
-                If Samples(i).ReturnGeneralSoilType(Samples(i).SBTn) = MOD_SoilCodes.SoilType.Undrained Then
+                If Samples(i).ReturnGeneralSoilType(Samples(i).SBTn) = MODsoils.SOILtype.Undrained Then
                     If UndrainedState > 0 Then
                         tArray(nVal) = 0
                     End If
@@ -671,7 +671,7 @@ L0:
                 tArray(nVal) = Samples(i).MeanSu
                 ' Here the test is reversed from FindAveragePHI. With UndrainedState equal to 0,
                 ' undrained samples are stored as Su 0.
-                If Samples(i).ReturnGeneralSoilType(Samples(i).SBTn) = MOD_SoilCodes.SoilType.Undrained Then
+                If Samples(i).ReturnGeneralSoilType(Samples(i).SBTn) = MODsoils.SOILtype.Undrained Then
                     If UndrainedState = 0 Then
                         tArray(nVal) = 0
                     End If

@@ -1,11 +1,6 @@
 ' Enumerations that callers of this type name and no file held; members as the callers use them.
 Namespace DEEPEX2014
 Partial Module MOD_InclinoViewer
-    Public Enum unitSystem
-        Orthogonal
-    End Enum
-End Module
-Partial Module MOD_InclinoViewer
     Partial Class Inclino
         Public Enum GeotechType
             Esp

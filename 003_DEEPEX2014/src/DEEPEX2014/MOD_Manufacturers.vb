@@ -23,7 +23,7 @@ Namespace DEEPEX2014
                 Dim BasicFraction As Double, BIAS_A As Double, BIAS_B As Double, X1 As Double, X2 As Double, Y1 As Double, Y2 As Double
                 Dim Sa As Double = 0.0#, Sb As Double = 0.0#
                 Dim RowA As Double = 0, RowB As Double = 0, iArg As String
-                Dim isDX = MOD_InclinoViewer.MySite.UnitsDx = MOD_InclinoViewer.unitSystem.Orthogonal
+                Dim isDX = MOD_InclinoViewer.MySite.UnitsDx = MOD_3D_Project.UnitSystem.Orthogonal
                 If isDX Then ADS = 12
                 Try
 
@@ -228,7 +228,7 @@ Namespace DEEPEX2014
                 Dim BasicFraction As Double, BIAS_A As Double, BIAS_B As Double
                 Dim Sa As Double = 0.0#, Sb As Double = 0.0#
                 Dim iArg As String
-                Dim isDX = MOD_InclinoViewer.MySite.UnitsDx = MOD_InclinoViewer.unitSystem.Orthogonal
+                Dim isDX = MOD_InclinoViewer.MySite.UnitsDx = MOD_3D_Project.UnitSystem.Orthogonal
                 If isDX Then ADS = 12
                 ' This reader always marks the instrument's checksums as being in DX units.
                 MyI.CheckSumsInDXunits = True

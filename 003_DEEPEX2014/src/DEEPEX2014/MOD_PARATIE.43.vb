@@ -697,7 +697,7 @@ GoRight2:
 
         ' Layer 0 is never adjusted, and only undrained layers are.
         For i = 1 To imax
-            If mysoils(MyB.MyLayers(i).LayerIndx).SoilType = MOD_SoilCodes.soiltype.UNDRAINED Then
+            If mysoils(MyB.MyLayers(i).LayerIndx).SoilType = MODsoils.SOILtype.UNDRAINED Then
                 ' For the last layer the profile is sampled a fixed depth below its top: 1.0, or
                 ' 5.0 when UnitSystem >= 1. Other layers are sampled midway, so tops at 10 and 4
                 ' give Z = 7.

@@ -251,9 +251,9 @@ Partial Module MOD_PileClass
             ' least as many entries as PY.
             For X3 = 0 To MyRes.PYcriteria(MyN).PY.GetUpperBound(0)
 
-                If PileSettlementCriteria.Item(X3).IsVisible = False Then GoTo NEXTX3
+                If PileSettlementCriteria(X3).IsVisible = False Then GoTo NEXTX3
 
-                If PileSettlementCriteria.Item(X3).IsActive = False Then GoTo NEXTX3
+                If PileSettlementCriteria(X3).IsActive = False Then GoTo NEXTX3
 
                 DefaultSingleDataSeriesSettings(MyGS2L, PileSettlementCriteria(X3).MyColor)
                 MyGS2L.MarkStyle = 0
@@ -548,9 +548,9 @@ L0:
 
             For X3 = 0 To MyRes.PYcriteria(MyN).PY.GetUpperBound(0)
 
-                If PileSettlementCriteria.Item(X3).IsVisible = False Then GoTo NEXTX3
+                If PileSettlementCriteria(X3).IsVisible = False Then GoTo NEXTX3
 
-                If PileSettlementCriteria.Item(X3).IsActive = False Then GoTo NEXTX3
+                If PileSettlementCriteria(X3).IsActive = False Then GoTo NEXTX3
 
                 DefaultSingleDataSeriesSettings(MyGS2L, PileSettlementCriteria(X3).MyColor)
                 MyGS2L.MarkStyle = 0

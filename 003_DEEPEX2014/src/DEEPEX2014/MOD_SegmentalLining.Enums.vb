@@ -1,10 +1,6 @@
 ' Enumerations that callers of this type name and no file held; members as the callers use them.
 Namespace DEEPEX2014
 Partial Module MOD_SegmentalLining
-    Public Enum Shape
-        Rectangular
-        Tapered
-    End Enum
     Public Enum TAPER_DEFINITION_TYPE
         Twist
         [Long]

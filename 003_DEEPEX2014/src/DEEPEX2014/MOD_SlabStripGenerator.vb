@@ -116,7 +116,7 @@ Module MOD_SlabStripGenerator
             Dim preferredInterval As Double = 0.25
             ' Minimum edge gap that gets filler strips: 0.25 in English units, and 0.25 × 0.4 =
             ' 0.1 for unit systems ranked above English.
-            If MOD_3D_Project.Project3D.GeneralInfo.UnitSystem > Mod_Math.eUnitSystem.English Then preferredInterval = 0.25 * 0.4
+            If MOD_3D_Project.Project3D.GeneralInfo.UnitSystem > MODprojectInfo.eUnitSystem.English Then preferredInterval = 0.25 * 0.4
             ' The For bound is read once, when the loop starts. Strips that AddRange appends
             ' inside the loop are therefore never visited as a pair, and only the original pile
             ' strips are compared. Those were added in increasing X, so each gap runs from the
@@ -480,7 +480,7 @@ Module MOD_SlabStripGenerator
             xmin = xmn
             Dim spacing As Double = MyBaseWidth / 4
             Dim preferredInterval As Double = 0.25
-            If MOD_3D_Project.Project3D.GeneralInfo.UnitSystem > Mod_Math.eUnitSystem.English Then preferredInterval = 0.25 * 0.4
+            If MOD_3D_Project.Project3D.GeneralInfo.UnitSystem > MODprojectInfo.eUnitSystem.English Then preferredInterval = 0.25 * 0.4
             If out.Count > 1 Then
                 For i As Integer = 0 To out.Count - 2
                     xmin = out(i).N1.X + out(i).Width / 2
@@ -1574,7 +1574,7 @@ Module MOD_SlabStripGenerator
 
             If vps.Count > 0 Then
                 Dim criticalM As Double = 3 ''maximum 3 kN*m ultimate moment per 1 m width of wall
-                If DS.ProjectInfo.UnitSystem > Mod_Math.eUnitSystem.English Then
+                If DS.ProjectInfo.UnitSystem > MODprojectInfo.eUnitSystem.English Then
                     ' For unit systems above English the value becomes ConvLD × 0.10. criticalM is
                     ' what is passed as MinSpacing, and -1 as maxSpacing.
                     criticalM = DS.ProjectInfo.ConvLD * 0.10
@@ -2623,7 +2623,7 @@ Module MOD_SlabStripGenerator
             If FT.Piles(o.iPILE).UseHeaderPlate Then h_emb += FT.Piles(o.iPILE).PlateT
 
             Dim L As Double = 0.25 'external row of reinforcement 0.25 thumb rule so that we execute the external comression steel and the internal pressure skin concrete
-            If MyI.UnitSystem > Mod_Math.eUnitSystem.English Then L = 10 'mm
+            If MyI.UnitSystem > MODprojectInfo.eUnitSystem.English Then L = 10 'mm
             ' The depth runs from the pile head to the cap top. A header plate adds its thickness
             ' to the embedment, and a negative embedment counts as zero.
             Dim a As Double = FT.T - h_emb * MyI.ConvDX

@@ -12,12 +12,6 @@ Partial Module MOD_SoilCodes
         SCALESCOUREARTH
         SCALELOADONLY
     End Enum
-    Public Enum SoilType
-        Undrained
-    End Enum
-    Public Enum soiltype
-        UNDRAINED
-    End Enum
     Public Enum eCalculationType
         RetainingWall
     End Enum
@@ -26,13 +20,6 @@ Partial Module MOD_SoilCodes
     End Enum
     Public Enum SoilCodeDefinitions
         PENDOT
-    End Enum
-    Public Enum SupportType
-        Tieback
-        Strut
-        Raker
-        Slab
-        Dead
     End Enum
     Public Enum BasalFSeq
         Standard

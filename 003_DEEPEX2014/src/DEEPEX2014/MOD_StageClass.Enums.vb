@@ -21,6 +21,12 @@ Partial Module MOD_StageClass
     End Enum
     Public Enum PressureMethod
         WongCh4_Lam
+        FullPassive
+        FullActive
+        AdaptiveApparent_Block
+        RankineActive
+        WongCh3
+        WongCh5
     End Enum
 End Module
 End Namespace

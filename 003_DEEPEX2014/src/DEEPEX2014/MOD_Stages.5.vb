@@ -143,7 +143,7 @@ line1120:
                             ' GetNumberOfStages already counts the inserted stage, so this runs
                             ' the same downward shift as above.
                             For k = .GetNumberOfStages To MyN + 1 Step -1
-                                .PrescribedLoads.Item(j).IsActive.Item(k) = .PrescribedLoads.Item(j).IsActive.Item(k - 1)
+                                .PrescribedLoads(j).IsActive(k) = .PrescribedLoads(j).IsActive(k - 1)
                             Next
                         End If
                     Next

@@ -11,6 +11,11 @@ Partial Module MOD_SteelBeams
         SteelKingPost
         CoverPlate
         CircularSection
+        Pipe
+        Pipes
+        W_Beam
+        HSS_Beam
+        handDug
     End Enum
     Public Enum SteelBeam_Types
         tPipe
@@ -24,9 +29,6 @@ Partial Module MOD_SteelBeams
         ROUND_PIPE
         HOLLOW_RECT_SECTION
         WIDE_FLG_SECTION
-    End Enum
-    Public Enum SectionType
-        Section_HD
     End Enum
     Public Enum eSteelBeamShape
         Ibeam

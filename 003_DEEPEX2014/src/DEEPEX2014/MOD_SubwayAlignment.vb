@@ -122,9 +122,9 @@ Partial Public Module MOD_SubwayAlignment
                                                                  )
             Dim mytr As Double = 1
             Select Case p3.GeneralInfo.UnitSystem
-                Case ModMain.UnitSystem.US_FEET
+                Case MOD_3D_Project.UnitSystem.US_FEET
                     mytr = 3.28084
-                Case ModMain.UnitSystem.SI
+                Case MOD_3D_Project.UnitSystem.SI
                     mytr = 1
 
             End Select
@@ -355,7 +355,7 @@ L0:
             Dim MyMultiplier As Double = 10
             ' Any unit system ranked after SI in the enum gets 2.5 instead of 10 for the
             ' point-list multiplier.
-            If Project3D.GeneralInfo.UnitSystem > ModMain.UnitSystem.SI Then
+            If Project3D.GeneralInfo.UnitSystem > MOD_3D_Project.UnitSystem.SI Then
                 MyMultiplier = 2.5
             End If
             For ip = 0 To Points.Count - 1

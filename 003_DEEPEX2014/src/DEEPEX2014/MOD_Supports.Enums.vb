@@ -43,6 +43,22 @@ End Module
 Partial Module MOD_Supports
     Public Enum SupportTypes
         Salzman1995Tied
+        mseT1
+        mseT2
+        mseT3
+        Tieback
+        FreeStruts
+        CornerSupports
+        WaleBeam
+        Soldier
+        Raker
+        BlackTip
+        Strip
+        Dowel
+        MassConcrete
+        pile
+        GENERAL
+        MSE
     End Enum
     Public Enum S_TYPES
         AH
@@ -55,10 +71,57 @@ Partial Module MOD_Supports
         Wire
         Brace
     End Enum
+End Module
+Partial Module MOD_Supports
     Public Enum SupportType
-        Anchor
+        Tieback
         Strut
         Raker
+        Slab
+        Dead
+        Anchor
+        BraceUnique
+        TopStrut
+        COLUMN
+        WALESUPPORT
+        TieBackAnchor
+        Tiebacks_Grout_Body_MultipleDrilledHoles
+        Strut_2D_Simple
+        Raker_Typical
+        CantileveredNonDrivenPier
+        Wale
+        Support_Tieback
+        Support_Strut
+        Support_Raker
+        Support_Slab
+        Support_FixedLink
+        Support_Spring
+        Support_Waller
+        Support_Pile
+        Support_SoilNail
+        Support_Jetting
+        Support_ConcretePile
+        none
+        ActionPlane
+        DropBar
+        Passive
+        RigidConstraint
+        MaxAxialLoad
+        SupportTypes
+        FIXED
+        SPRING_COEFFICIENT
+        PILE
+        GEOGRID
+        STEELGRID_SPRING
+        GEOTEXTILE
+        TIEBACKgeo
+        Wall
+        UserCustom
+        SupportElement
+        RockAnchor
+        SoilNail
+        UserFenderSystem
+        CIPE
     End Enum
 End Module
 End Namespace

@@ -42,6 +42,7 @@ Partial Module MOD_TiltMeter
             StressMeters
             ThermalString
             GenericSensor
+            StrainG
         End Enum
     End Class
 End Module

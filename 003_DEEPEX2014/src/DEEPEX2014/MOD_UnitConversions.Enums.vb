@@ -1,8 +1,3 @@
 ' Enumerations that callers of this type name and no file held; members as the callers use them.
 Namespace DEEPEX2014
-Partial Module MOD_UnitConversions
-    Public Enum UnitSystem
-        SI_KN = 0
-    End Enum
-End Module
 End Namespace

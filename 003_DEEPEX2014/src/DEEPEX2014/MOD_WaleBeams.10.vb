@@ -273,7 +273,7 @@ Partial Module MOD_WaleBeams
                 Select Case WLS(HID).Type
                     Case WaleSectionTypes.Beam
                         Ang = 0
-                        If WLS(HID).BM.Type = MOD_SteelBeams.SectionType.Section_HD Then
+                        If WLS(HID).BM.Type = MOD_ConcreteSections.SectionType.Section_HD Then
                             ' An HD section with exactly two beams is drawn in one call, at the
                             ' support point, as channels on a top plate.
                             If WLS(HID).nBeams = 2 And WLS(HID).UseMultipleBeams Then

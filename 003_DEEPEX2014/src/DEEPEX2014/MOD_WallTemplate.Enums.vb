@@ -5,6 +5,7 @@ Partial Module MOD_WallTemplate
         Top_of_Structure
         Secant_Pile
         Soldier_Pile_Lagging
+        TieBackTypes
     End Enum
 End Module
 Partial Module MOD_WallTemplate

@@ -4,9 +4,33 @@ Partial Module MOD_Walls
     Public Enum WallTypes
         WALL_TYPE_SECANT_PILE
         WALL_TYPE_SPTC
+        Secant
+        SoldierPile
+        UserDefined
+        SHEETPILE
+        SOLDIER_PILE
+        IBeamPile
+        TangentPile
+        SecantPile
+        Bearing_Pile
+        Drilled_Pile
+        Lagging
+        Slurry
     End Enum
     Public Enum Muro_Method
         MURO_GEO_JET_GROUTING_WALL
+        MURO_SOLDIER
+        MURO_WALL
+        MURO_CONTIGUOUS
+        MURO_TIRANTI
+        MURO_DINPLATE
+        MURO_PILA
+        MURO_SOLETTA
+        MURO_GEO_COMBINED_SPWALL
+        MURO_GEO_BOX_SPWALL
+        MURO_GENERIC_SHEETPILE
+        MURO_GEO_CORRUG_SPWALL
+        MURO_LINING
     End Enum
     Public Enum LaggingType
         Timber
@@ -19,6 +43,11 @@ Partial Module MOD_Walls
         sheetPile_JP_TYPE
         sheetPile
         NotUsed
+        Secant_RC
+        Tangent_RC
+        Soldierpile
+        ConcreteSlurry
+        Tieback
     End Enum
     Public Enum eWallGeneralType
         MONOLITHIC

@@ -50,7 +50,7 @@ Partial Module MOD_Warnings
                         Dim WarningHeader As String = ""
                         Dim Location As String = ""
                         Select Case DS.Supports(iW).Type
-                            Case MOD_SoilCodes.SupportType.Tieback
+                            Case MOD_Supports.SupportType.Tieback
                                 ThisIsstrut = True
                                 ' A tieback with both wall indices set spans two walls. It gets
                                 ' only the structural checks and keeps an empty Location text.
@@ -62,16 +62,16 @@ Partial Module MOD_Warnings
 
                                 End If
 
-                            Case MOD_SoilCodes.SupportType.Strut
+                            Case MOD_Supports.SupportType.Strut
                                 ThisIsstrut = True
                                 Location = " Strut @ EL. " & Math.Round(DS.Supports(iW).Z, 3) & " " & P3.GeneralInfo.UnitL
-                            Case MOD_SoilCodes.SupportType.Raker
+                            Case MOD_Supports.SupportType.Raker
                                 ThisIsstrut = True
                                 Location = " Raker @ EL. " & Math.Round(DS.Supports(iW).Z, 3) & " " & P3.GeneralInfo.UnitL
-                            Case MOD_SoilCodes.SupportType.Slab
+                            Case MOD_Supports.SupportType.Slab
                                 ThisIsstrut = True
                                 Location = " Slab @ EL. " & Math.Round(DS.Supports(iW).Z, 3) & " " & P3.GeneralInfo.UnitL
-                            Case MOD_SoilCodes.SupportType.Dead
+                            Case MOD_Supports.SupportType.Dead
                         End Select
 
                         If ThisIsGroundAnchor Then
@@ -120,7 +120,7 @@ Partial Module MOD_Warnings
 
                             ' A slab can get two code 6 entries in one stage: the force one above
                             ' and this one, which reports the stress ratio instead of the force.
-                            If iSupType = MOD_SoilCodes.SupportType.Slab Then
+                            If iSupType = MOD_Supports.SupportType.Slab Then
 
                                 Dim [ctype] As Integer = 6
                                 Dim tmp As Double = Math.Abs(Math.Round(DS.Supports(iW).StressCheck(iSt), 3))

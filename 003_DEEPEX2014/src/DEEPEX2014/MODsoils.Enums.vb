@@ -1,11 +1,6 @@
 ' Enumerations that callers of this type name and no file held; members as the callers use them.
 Namespace DEEPEX2014
 Partial Module MODsoils
-    Public Enum SOILtype
-        CLAY
-        GRAVEL
-        SILT
-    End Enum
     Public Enum General_SoilType
         Undrained
     End Enum
@@ -17,6 +12,9 @@ Partial Module MODsoils
     End Enum
     Public Enum eSoilType
         CPGA_MATERIAL
+        eCohesive
+        Clay
+        Sand
     End Enum
     Public Enum enuSoilType
         CLAY
@@ -36,5 +34,22 @@ Partial Module MODsoils
             Granular
         End Enum
     End Class
+End Module
+Partial Module MODsoils
+    Public Enum SOILtype
+        CLAY
+        GRAVEL
+        SILT
+        Undrained
+        SAND
+        IGM
+        ROCK
+    End Enum
+End Module
+Partial Module MODsoils
+    Public Enum InputMethodEnum
+        Undrained_Su
+        HoekBrown
+    End Enum
 End Module
 End Namespace

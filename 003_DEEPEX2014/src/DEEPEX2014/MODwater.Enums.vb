@@ -15,9 +15,17 @@ Partial Module MODwater
         Right_Waterpoint_BC
         Middle_Perforated_Wall_Bottom
         Middle_Right_BC
+        Outside_BC
+        Bottom
     End Enum
     Public Enum WaterModes
         FiniteElement_PLAXIS
+        NetMode
+        kCalculator
+        RectangularNet
+        FlowNet
+        Custom
+        FEM
     End Enum
 End Module
 End Namespace

@@ -14,19 +14,14 @@ Partial Module ModMain
     End Enum
     Public Enum eUnit
         English = 1
+        ImperialLbsInch = 1
     End Enum
     Public Enum enumSoilType
         IsCohesive_
+        Rock
     End Enum
     Public Enum enmWaterProfile
         Custom
-    End Enum
-    Public Enum UnitSystem
-        US_FEET = 1
-        SI = 0
-    End Enum
-    Public Enum SupportType
-        BraceUnique
     End Enum
 End Module
 Partial Module ModMain

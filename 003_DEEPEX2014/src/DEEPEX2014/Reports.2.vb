@@ -37,7 +37,7 @@ Partial Module Reports
     Public Function createReportQuickSummary(ByVal dsIndex As Integer, ByVal withSketch As Boolean, ByVal withDiagrams As Boolean) As XtraReport
         If defaultTemplate Is Nothing Then defaultTemplate = New ReportTemplate
         Try
-            Dim curDs As MOD_DesignSectionClass.DesignSection = MOD_3D_Project.Project3D.DesignSections.Item(dsIndex)
+            Dim curDs As MOD_DesignSectionClass.DesignSection = MOD_3D_Project.Project3D.DesignSections(dsIndex)
             ' A section that is not calculated gives Nothing, the same result as any exception
             ' thrown while building.
             If Not curDs.IsCalculated Then

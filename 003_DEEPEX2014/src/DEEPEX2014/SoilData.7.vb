@@ -254,7 +254,7 @@ Partial Public Class SoilData
     Private Sub TRC_Nspt_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles TRC_Nspt.Scroll
         Dim I, UV As Integer
         Dim Nspt, Fr, Ky, EL, SUT, G, V As Double
-        UV = MOD_3D_Project.Project3D.DesignSections.Item(0).ProjectInfo.UnitSystem
+        UV = MOD_3D_Project.Project3D.DesignSections(0).ProjectInfo.UnitSystem
         I = SoilList1.SelectedIndex + 1
         Ky = MySoils(I).FR
         V = MySoils(I).v

@@ -15,7 +15,8 @@ Partial Module MOD_Tunnels
         Public Ni(,), Nj(,), Qi(,), Qj(,), Mi(,), Mj(,) As Double
         Public Nmax(), Nmin(), Qmax(), Qmin(), Mmax(), Mmin() As Double
         Public Dxmax(), dxmin(), Dymax(), dymin() As Double
-        Public McapL(,), McapR(,), VcapBOT(,), VcapTOP(,) As Double
+        Public McapL(,), McapR(,), VcapBOT(,), VcapTOP(,), Pcap(,) As Double
+        Public TlossFire() As Double   ' loss of lining thickness by fire, per stage
         Public StressCheck(,), StressCheckM(,), StressCheckP(,), StressCheckV(,) As Double
         Public StressCheckMax As Double
         Public StressCheckMaxMST(), StressCheckMaxPST(), StressCheckMaxV() As Double
@@ -38,7 +39,8 @@ Partial Module MOD_Tunnels
             ReDim Dxmax(nStages) : ReDim dxmin(nStages)
             ReDim Dymax(nStages) : ReDim dymin(nStages)
             ReDim McapL(n, nStages) : ReDim McapR(n, nStages)
-            ReDim VcapBOT(n, nStages) : ReDim VcapTOP(n, nStages)
+            ReDim VcapBOT(n, nStages) : ReDim VcapTOP(n, nStages) : ReDim Pcap(n, nStages)
+            ReDim TlossFire(nStages)
             ReDim StressCheck(n, nStages) : ReDim StressCheckM(n, nStages)
             ReDim StressCheckP(n, nStages) : ReDim StressCheckV(n, nStages)
             StressCheckMax = 0
@@ -103,7 +105,7 @@ Partial Module MOD_Tunnels
             Dim n As Integer = Mi.GetUpperBound(0)
             If n < 1 Then Return
             For s As Integer = 0 To Mi.GetUpperBound(1)
-                For Each A As Double(,)() In {New Double(,)() {Ni, Nj}, New Double(,)() {Qi, Qj}, New Double(,)() {Mi, Mj}}
+                For Each A As List(Of Double(,)) In {New List(Of Double(,)) From {Ni, Nj}, New List(Of Double(,)) From {Qi, Qj}, New List(Of Double(,)) From {Mi, Mj}}
                     Dim vi As Double(,) = A(0), vj As Double(,) = A(1)
                     For k As Integer = 1 To n - 1
                         Dim av As Double = (vi(k, s) + vj(k, s)) / 2
@@ -133,7 +135,7 @@ Partial Module MOD_Tunnels
             Return best
         End Function
 
-        Private Shared Sub MinMax2(ByVal MyN As Integer, ByRef vMin As Double, ByRef vMax As Double, ParamArray A()(,) As Double)
+        Private Shared Sub MinMax2(ByVal MyN As Integer, ByRef vMin As Double, ByRef vMax As Double, ParamArray A As Object())
             vMin = 0 : vMax = 0
             Dim first As Boolean = True
             For Each v As Double(,) In A
@@ -165,10 +167,10 @@ Partial Module MOD_Tunnels
             MinMax2(MyN, vMin, vMax, qx, qy)
         End Sub
 
-        Private Shared ReadOnly ArrayNames As String() = {"dx", "dy", "qx", "qy", "Ni", "Nj", "Qi", "Qj", "Mi", "Mj", "McapL", "McapR", "VcapBOT", "VcapTOP",
+        Private Shared ReadOnly ArrayNames As String() = {"dx", "dy", "qx", "qy", "Ni", "Nj", "Qi", "Qj", "Mi", "Mj", "McapL", "McapR", "VcapBOT", "VcapTOP", "Pcap",
             "StressCheck", "StressCheckM", "StressCheckP", "StressCheckV", "crackWidth"}
-        Private Function Arrays2D() As Double(,)()
-            Return {dx, dy, qx, qy, Ni, Nj, Qi, Qj, Mi, Mj, McapL, McapR, VcapBOT, VcapTOP, StressCheck, StressCheckM, StressCheckP, StressCheckV, crackWidth}
+        Private Function Arrays2D() As List(Of Double(,))
+            Return New List(Of Double(,)) From {dx, dy, qx, qy, Ni, Nj, Qi, Qj, Mi, Mj, McapL, McapR, VcapBOT, VcapTOP, Pcap, StressCheck, StressCheckM, StressCheckP, StressCheckV, crackWidth}
         End Function
         Private Sub SetArray2D(ByVal name As String, ByVal v As Double(,))
             Select Case name
@@ -186,6 +188,7 @@ Partial Module MOD_Tunnels
                 Case "McapR" : McapR = v
                 Case "VcapBOT" : VcapBOT = v
                 Case "VcapTOP" : VcapTOP = v
+                Case "Pcap" : Pcap = v
                 Case "StressCheck" : StressCheck = v
                 Case "StressCheckM" : StressCheckM = v
                 Case "StressCheckP" : StressCheckP = v
@@ -202,7 +205,7 @@ Partial Module MOD_Tunnels
             w.WriteElementString("IsActive", DeepExLink.Utilities.XML.ExportToXMLstring(IsActive, True))
             w.WriteElementString("x", DeepExLink.Utilities.XML.ExportToXMLstring(x, True))
             w.WriteElementString("y", DeepExLink.Utilities.XML.ExportToXMLstring(y, True))
-            Dim A As Double(,)() = Arrays2D()
+            Dim A As List(Of Double(,)) = Arrays2D()
             For i As Integer = 0 To ArrayNames.Length - 1
                 If A(i) IsNot Nothing Then WriteDoubleBooleanArrayToXML(w, A(i), ArrayNames(i))
             Next

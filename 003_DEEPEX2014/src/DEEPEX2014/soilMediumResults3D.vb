@@ -264,7 +264,7 @@ Public Class soilMediumResults3D
         ' Only elements active at stage stg contribute. elementCount is passed along so that each
         ' node's number of contributing elements is known for the division.
         For i As Integer = 0 To soilElements.Count - 1
-            If soilElements.Item(i).Active.Item(stg) = True Then
+            If soilElements(i).Active(stg) = True Then
                 soilElements.Item(i).UpdateStresses(Me, elementCount, updateSteadyWater)
             End If
         Next
@@ -273,7 +273,7 @@ Public Class soilMediumResults3D
             ' For example, three elements giving 10, 20 and 30 sum to 60 and average to 20. Nodes
             ' with a zero count are skipped, which avoids division by zero. Nodes inactive at stg
             ' are left undivided even when their count is nonzero.
-            If soilnodes.Item(j).Active.Item(stg) = True And elementCount(j) <> 0 Then
+            If soilnodes(j).Active(stg) = True And elementCount(j) <> 0 Then
                 sxx(j) = sxx(j) / elementCount(j)
                 syy(j) = syy(j) / elementCount(j)
                 szz(j) = szz(j) / elementCount(j)

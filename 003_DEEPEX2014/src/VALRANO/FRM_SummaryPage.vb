@@ -185,70 +185,70 @@ Partial Public Class FRM_SummaryPage
                     '
                 Case 1
                     '
-                    Mod_Math.CopyDataGridToClipBoard(DGV_Supports)
+                    ModMain.CopyDataGridToClipBoard1(DGV_Supports)
                     '
                 Case 2
                     '
-                    Mod_Math.CopyDataGridToClipBoard(DGV_Wall)
+                    ModMain.CopyDataGridToClipBoard1(DGV_Wall)
                     '
                 Case 3
                     '
-                    Mod_Math.CopyDataGridToClipBoard(DGV_WallVsStage)
+                    ModMain.CopyDataGridToClipBoard1(DGV_WallVsStage)
                 Case 4
                     '
-                    Mod_Math.CopyDataGridToClipBoard(DGV_SupportsVsStage)
+                    ModMain.CopyDataGridToClipBoard1(DGV_SupportsVsStage)
                 Case 5
                     '
-                    Mod_Math.CopyDataGridToClipBoard(DGV_SupportDS)
+                    ModMain.CopyDataGridToClipBoard1(DGV_SupportDS)
                 Case 6
                     '
-                    Mod_Math.CopyDataGridToClipBoard(DGV_ToeFSvsStage)
+                    ModMain.CopyDataGridToClipBoard1(DGV_ToeFSvsStage)
                 Case 7
                     '
-                    Mod_Math.CopyDataGridToClipBoard(DGV_SupportCheckVsStage)
+                    ModMain.CopyDataGridToClipBoard1(DGV_SupportCheckVsStage)
                 Case 8
-                    Mod_Math.CopyDataGridToClipBoard(DGV_ToeFSResistDrive)
+                    ModMain.CopyDataGridToClipBoard1(DGV_ToeFSResistDrive)
                 Case 9
-                    Mod_Math.CopyDataGridToClipBoard(DGV_Shear)
+                    ModMain.CopyDataGridToClipBoard1(DGV_Shear)
                 Case 10
-                    Mod_Math.CopyDataGridToClipBoard(DGV_DSview)
+                    ModMain.CopyDataGridToClipBoard1(DGV_DSview)
                 Case 11
-                    Mod_Math.CopyDataGridToClipBoard(DGV_ExtendedSummary)
+                    ModMain.CopyDataGridToClipBoard1(DGV_ExtendedSummary)
                 Case 12
-                    Mod_Math.CopyDataGridToClipBoard(DGV_ExtendedOneDS)
+                    ModMain.CopyDataGridToClipBoard1(DGV_ExtendedOneDS)
                 Case 13
                     '
-                    Mod_Math.CopyDataGridToClipBoard(DGV_KpDown)
+                    ModMain.CopyDataGridToClipBoard1(DGV_KpDown)
                     '
                 Case 14
                     '
-                    Mod_Math.CopyDataGridToClipBoard(DGV_SupportsEach)
+                    ModMain.CopyDataGridToClipBoard1(DGV_SupportsEach)
                     '
                     '
                 Case 15
-                    Mod_Math.CopyDataGridToClipBoard(DGV_Reinforcement)
+                    ModMain.CopyDataGridToClipBoard1(DGV_Reinforcement)
                     '
                 Case 16
                     '
-                    Mod_Math.CopyDataGridToClipBoard(DGV_Lag)
+                    ModMain.CopyDataGridToClipBoard1(DGV_Lag)
                     '
                 Case 17
-                    Mod_Math.CopyDataGridToClipBoard(DGV_BasalFS)
+                    ModMain.CopyDataGridToClipBoard1(DGV_BasalFS)
                     '
                 Case 18
-                    Mod_Math.CopyDataGridToClipBoard(DGV_Cracking)
+                    ModMain.CopyDataGridToClipBoard1(DGV_Cracking)
                     '
                     '
                 Case 19
                     '
                     '
                 Case 20
-                    Mod_Math.CopyDataGridToClipBoard(DGR_SlopeOne)
+                    ModMain.CopyDataGridToClipBoard1(DGR_SlopeOne)
                 Case 21
 
-                    Mod_Math.CopyDataGridToClipBoard(DGV_WalesOneDS)
+                    ModMain.CopyDataGridToClipBoard1(DGV_WalesOneDS)
                 Case 22
-                    Mod_Math.CopyDataGridToClipBoard(DGR_SoilNailsOneDS)
+                    ModMain.CopyDataGridToClipBoard1(DGR_SoilNailsOneDS)
                 Case 23
                     '
                     Dim strTemp As String = Tab_CostsAll.SelectedTabPage.Name.ToString
@@ -256,29 +256,29 @@ Partial Public Class FRM_SummaryPage
                     ' makes its branch copy nothing, without any error.
                     If strTemp = Tab_Cost_Summary.Name.ToString Then
                         '
-                        Mod_Math.CopyDataGridToClipBoard(DGV_Costs_All)
+                        ModMain.CopyDataGridToClipBoard1(DGV_Costs_All)
                         '
                     ElseIf strTemp = Tab_Cost_Supports.Name.ToString Then
                         '
-                        Mod_Math.CopyDataGridToClipBoard(DGV_Costs_Support)
+                        ModMain.CopyDataGridToClipBoard1(DGV_Costs_Support)
                         '
                     ElseIf strTemp = Tab_Cost_Excavation.Name.ToString Then
                         '
-                        Mod_Math.CopyDataGridToClipBoard(DGV_Costs_Excavation)
+                        ModMain.CopyDataGridToClipBoard1(DGV_Costs_Excavation)
                         '
                     ElseIf strTemp = Tab_Cost_Walers.Name.ToString Then
                         '
-                        Mod_Math.CopyDataGridToClipBoard(DGV_Costs_Walers)
+                        ModMain.CopyDataGridToClipBoard1(DGV_Costs_Walers)
                         '
                     ElseIf strTemp = Tab_Cost_Walls.Name.ToString Then
 
-                        Mod_Math.CopyDataGridToClipBoard(DGV_Costs_Wall)
+                        ModMain.CopyDataGridToClipBoard1(DGV_Costs_Wall)
                         '
                     End If
                     '
                 Case 24
                     '
-                    Mod_Math.CopyDataGridToClipBoard(DGV_HeelBlocks)
+                    ModMain.CopyDataGridToClipBoard1(DGV_HeelBlocks)
                     '
                 Case Else
 

@@ -122,9 +122,9 @@ Partial Public Class FRM_UserConcreteSection
     End Sub
 
     Private Sub UpdateShapeLists()
-        UploadARebarCBX(CBX_Rbot, MOD_Concrete.Rebars, P3.DesignSections.Item(ModMain.nDesignSection).SizeStandard, 0)
-        UploadARebarCBX(CBX_Rtop, MOD_Concrete.Rebars, P3.DesignSections.Item(ModMain.nDesignSection).SizeStandard, 0)
-        UploadARebarCBX(CBX_Rv, MOD_Concrete.Rebars, P3.DesignSections.Item(ModMain.nDesignSection).SizeStandard, 0)
+        UploadARebarCBX(CBX_Rbot, MOD_Concrete.Rebars, P3.DesignSections(ModMain.nDesignSection).SizeStandard, 0)
+        UploadARebarCBX(CBX_Rtop, MOD_Concrete.Rebars, P3.DesignSections(ModMain.nDesignSection).SizeStandard, 0)
+        UploadARebarCBX(CBX_Rv, MOD_Concrete.Rebars, P3.DesignSections(ModMain.nDesignSection).SizeStandard, 0)
         CBX_N_of_stirrup_legs.Items.Clear()
         CBX_N_of_stirrup_legs.Items.Add(2)
         CBX_N_of_stirrup_legs.Items.Add(3)

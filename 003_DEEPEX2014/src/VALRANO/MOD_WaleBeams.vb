@@ -201,7 +201,7 @@ Partial Module MOD_WaleBeams
                 If DS(I).Supports.Count = 0 Then Continue For
                 If DS(I).IsCalculated = False Then Continue For
                 For J = 0 To DS(I).Supports.Count - 1
-                    If DS(I).Supports(J).Type = ModMain.SupportType.BraceUnique And DS(I).Supports(J).Index = MyU Then
+                    If DS(I).Supports(J).Type = MOD_Supports.SupportType.BraceUnique And DS(I).Supports(J).Index = MyU Then
                         'perform comparison
                         For K = 0 To DS(I).Supports(J).IsActive.GetUpperBound(0)
                             If DS(I).Supports(J).StressCheck(K) > MyFS Then

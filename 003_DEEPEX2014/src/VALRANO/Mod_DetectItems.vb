@@ -53,7 +53,7 @@ Module MOD_DetectItems
                                 If DS.WallElements(J).WallIndex = i Then
                                     ' An element's hit width comes from the wall section it uses
                                     ' at stage MyN, again with at least 0.5.
-                                    If (Xcur >= DS.WallElements(J).X And Xcur <= DS.WallElements(J).X + Math.Max(Project3D.WallSections.Item(DS.WallElements(J).WallProperty(MyN)).W, 0.5)) Then
+                                    If (Xcur >= DS.WallElements(J).X And Xcur <= DS.WallElements(J).X + Math.Max(Project3D.WallSections(DS.WallElements(J).WallProperty(MyN)).W, 0.5)) Then
                                         If (Zcur <= DS.WallElements(J).Top And Zcur >= DS.WallElements(J).Bottom) Then
                                             W = i
                                             ' An element hit returns at once with the index of the

@@ -74,12 +74,15 @@ Partial Module Mod_Math
         If X2 = X1 Then Return Y1
         Return Y1 + (x - X1) * (Y2 - Y1) / (X2 - X1)
     End Function
+    Function Find_VALinBetweenX(ByVal x As Double, ByVal P1 As Dpoint, ByVal P2 As Dpoint) As Double
+        Return Find_VALinBetweenX(x, P1.X, P1.Y, P2.X, P2.Y)
+    End Function
     ''' <summary>
     ''' Forward sibling of Find_VALatX_Reverse: walks the X-Y polyline from segment StartI1 (0 when
     ''' negative) and interpolates Y at Xi1 in the first segment containing it; the earlier segments
     ''' are tried after. StartI1 is left at the segment found (-1 with no match, VAL = 0).
     ''' </summary>
-    Function Find_VALatX(ByRef X() As Double, ByRef Y() As Double, ByRef Xi1 As Double, ByRef VAL As Double, ByRef StartI1 As Integer) As Boolean
+    Function Find_VALatX(ByRef X() As Double, ByRef Y() As Double, ByRef Xi1 As Double, ByRef VAL As Double, Optional ByRef StartI1 As Integer = 0) As Boolean
         Dim i, k, nV, iStart As Integer
         VAL = 0.0#
         If X Is Nothing OrElse Y Is Nothing Then StartI1 = -1 : Return False

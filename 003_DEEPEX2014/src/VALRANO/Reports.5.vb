@@ -99,15 +99,15 @@ Partial Module Reports
         ''' index into Project3D.DesignSections.
         ''' </summary>
         Private Shared Function replaceVariables(ByVal text As String, ByVal designSectionIndex As Integer, ByVal stageIndex As Integer) As String
-            text = text.Replace("{project_name}", Project3D.DesignSections.Item(designSectionIndex).ProjectInfo.Name)
-            text = text.Replace("{company_name}", Project3D.DesignSections.Item(designSectionIndex).ProjectInfo.Company)
-            text = text.Replace("{engineer_name}", Project3D.DesignSections.Item(designSectionIndex).ProjectInfo.Engineer)
-            text = text.Replace("{file_number}", Project3D.DesignSections.Item(designSectionIndex).ProjectInfo.FileNumber)
+            text = text.Replace("{project_name}", Project3D.DesignSections(designSectionIndex).ProjectInfo.Name)
+            text = text.Replace("{company_name}", Project3D.DesignSections(designSectionIndex).ProjectInfo.Company)
+            text = text.Replace("{engineer_name}", Project3D.DesignSections(designSectionIndex).ProjectInfo.Engineer)
+            text = text.Replace("{file_number}", Project3D.DesignSections(designSectionIndex).ProjectInfo.FileNumber)
             ' Both time values use the current culture's format.
             text = text.Replace("{current_time_stamp}", System.DateTime.Now.ToString())
             text = text.Replace("{current_date}", System.DateTime.Now.ToShortDateString())
             text = text.Replace("{design_section_number}", designSectionIndex.ToString())
-            text = text.Replace("{design_section_name}", Project3D.DesignSections.Item(designSectionIndex).Name)
+            text = text.Replace("{design_section_name}", Project3D.DesignSections(designSectionIndex).Name)
             text = text.Replace("{file_name_full}", MyProjectFilename)
             Try
                 If (MyProjectFilename = "" Or MyProjectFilename Is Nothing) Then

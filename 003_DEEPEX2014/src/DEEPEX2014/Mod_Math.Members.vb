@@ -1,0 +1,36 @@
+' Members of Mod_Math that callers name and no file held, written from their callers.
+Namespace DEEPEX2014
+Partial Module Mod_Math
+
+    ''' <summary>
+    ''' Intersection of two infinite lines, each given by a point and a slope. With Line2Vertical
+    ''' the second line is the vertical through (x2, y2) and m2 is not used. False for parallel lines.
+    ''' </summary>
+    Function LinesInfiniteIntersect(ByVal x1 As Double, ByVal y1 As Double, ByVal m1 As Double, ByVal Line2Vertical As Boolean, ByVal x2 As Double, ByVal y2 As Double, ByVal m2 As Double, ByRef Xint As Double, ByRef Yint As Double) As Boolean
+        If Line2Vertical Then
+            Xint = x2
+            Yint = y1 + m1 * (x2 - x1)
+            Return True
+        End If
+        If m1 = m2 Then Return False
+        Xint = (y2 - y1 + m1 * x1 - m2 * x2) / (m1 - m2)
+        Yint = y1 + m1 * (Xint - x1)
+        Return True
+    End Function
+
+    ''' <summary>Adds V to every value of the list.</summary>
+    Sub AddValToListValues(ByRef L As List(Of Double), ByVal V As Double)
+        If L Is Nothing Then Exit Sub
+        For i As Integer = 0 To L.Count - 1
+            L(i) += V
+        Next
+    End Sub
+
+    ''' <summary>Rounds X up to the next multiple of Interval (X itself when Interval is not positive).</summary>
+    Function RoundNumberUpToInterval(ByVal X As Double, ByVal Interval As Double) As Double
+        If Interval <= 0 Then Return X
+        Return Math.Ceiling(X / Interval) * Interval
+    End Function
+
+End Module
+End Namespace
