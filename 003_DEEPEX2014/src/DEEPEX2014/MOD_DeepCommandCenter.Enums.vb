@@ -6,16 +6,6 @@ Partial Module MOD_DeepCommandCenter
             WallReinforcementsInteraction
             SoilInteraction
         End Enum
-        Public Enum Reasons
-            Item_Tieback
-            Item_Strut
-            Item_Raker
-            Item_WallReinforcementRightSide
-            Item_WallReinforcementLeftSide
-            Item_WallRebarSize
-            Item_WallRebarNumbers
-            Item_SelectAllItems
-        End Enum
     End Class
 End Module
 End Namespace

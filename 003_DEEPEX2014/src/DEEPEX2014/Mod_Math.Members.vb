@@ -32,5 +32,19 @@ Partial Module Mod_Math
         Return Math.Ceiling(X / Interval) * Interval
     End Function
 
+    ''' <summary>A copy of the image drawn at NewSize; HighQuality draws it with bicubic interpolation.</summary>
+    Function ResizeImage(ByVal Img As Image, ByVal NewSize As Size, ByVal HighQuality As Boolean) As Bitmap
+        Dim b As New Bitmap(Math.Max(1, NewSize.Width), Math.Max(1, NewSize.Height))
+        Using g As Graphics = Graphics.FromImage(b)
+            If HighQuality Then
+                g.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
+                g.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
+                g.PixelOffsetMode = Drawing2D.PixelOffsetMode.HighQuality
+            End If
+            g.DrawImage(Img, 0, 0, b.Width, b.Height)
+        End Using
+        Return b
+    End Function
+
 End Module
 End Namespace

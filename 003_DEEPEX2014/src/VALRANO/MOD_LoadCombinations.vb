@@ -8,6 +8,16 @@ Imports DEEPEX2014.MOD_UI
 Namespace DEEPEX2014
 Module MOD_LoadCombinations
     ''' <summary>
+    ''' Behave codes of a load in a combination, in the order of the form's combo items ("Ignore
+    ''' Load", "Unfavorable", "Favorable", "Automatic"), starting from -1.
+    ''' </summary>
+    Public Enum ItemBehave
+        AlwaysIgnore = -1
+        AlwaysUnfavorable = 0
+        AlwaysFavorable = 1
+        AlwaysAutomatic = 2
+    End Enum
+    ''' <summary>
     ''' Module-wide set that every LoadFactor_* function reads through DS.LoadCombinationIndex. The
     ''' arrays passed as parameters to the other routines are separate from this one unless the
     ''' caller passes this one.
