@@ -1263,7 +1263,7 @@ EXTT:
             P3.BuildingDamageSummary.DZmax = 0
             With P3.BuildingDamageSummary
                 Dim n As Integer
-                For Each E In BL
+                For Each E As MOD_ExtrudedStructure.ExtrudedStructure In BL
                     If Not Double.IsNaN(E.WallDamageSummary.TotalCostAverageMax) Then
                         .TotalCostAverageMax += E.WallDamageSummary.TotalCostAverageMax
                         .TotalCost95percentMax += E.WallDamageSummary.TotalCost95percentMax
@@ -1291,7 +1291,7 @@ EXTT:
                 For I = 0 To nST
                     Dim EMP As New Building_SettlementDamage
                     n = 0
-                    For Each E In BL
+                    For Each E As MOD_ExtrudedStructure.ExtrudedStructure In BL
                         Dim ii As Integer = E.DamageStageCosts.Count - 1
                         ii = Math.Min(ii, I)
                         If ii >= 0 Then

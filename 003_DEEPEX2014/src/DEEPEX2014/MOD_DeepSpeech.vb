@@ -462,7 +462,9 @@ Public Module MOD_DeepSpeech
             Dim w As New List(Of String)
             For Each s As String In words
                 Dim t As String = s.Trim.ToLower.TrimEnd(","c, "."c, "?"c, "!"c)
-                If t.EndsWith("s") AndAlso t.Length > 3 AndAlso Not IsNumeric(t) AndAlso Not t.EndsWith("ss") Then
+                ' A plural is read as its singular ("struts", "stages") unless the table holds the plural itself.
+                If t.EndsWith("s") AndAlso t.Length > 3 AndAlso Not IsNumeric(t) AndAlso Not t.EndsWith("ss") AndAlso
+                   Not MyVoiceActions.Exists(Function(a) a.Words.Contains(t)) Then
                     Dim t1 As String = t.Substring(0, t.Length - 1)
                     If MyVoiceActions.Exists(Function(a) a.Words.Contains(t1)) Then t = t1
                 End If

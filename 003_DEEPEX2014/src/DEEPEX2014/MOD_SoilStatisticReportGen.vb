@@ -89,7 +89,7 @@ Module MOD_SoilStatisticReportGen
                 If v.ContainsGeneralTypeEquation(2) Then
                     S += vbCrLf
                     S += "Soil density and total unit weights determined in accordance with:" & vbCrLf
-                    For Each E In v.ListEq
+                    For Each E As Integer In v.ListEq
                         If v.ContainsGeneralTypeEquation(2, E) Then
                             REFINDEX += 1
                             S += "Equation " & CStr(REFINDEX) & ": " & MOD_SoilEquationList.SoilEquationReferenceList.ReturnReferenceDescription(E) & vbCrLf
@@ -100,7 +100,7 @@ Module MOD_SoilStatisticReportGen
                 If v.ContainsGeneralTypeEquation(0) Then
                     S += vbCrLf
                     S += "Internal soil friction angle determined in accordance with:" & vbCrLf
-                    For Each E In v.ListEq
+                    For Each E As Integer In v.ListEq
                         If v.ContainsGeneralTypeEquation(0, E) Then
                             REFINDEX += 1
                             S += "Equation " & CStr(REFINDEX) & ": " & MOD_SoilEquationList.SoilEquationReferenceList.ReturnReferenceDescription(E) & vbCrLf
@@ -111,7 +111,7 @@ Module MOD_SoilStatisticReportGen
                 If v.ContainsGeneralTypeEquation(1) Then
                     S += vbCrLf
                     S += "Undrained shear strengths determined in accordance with:" & vbCrLf
-                    For Each E In v.ListEq
+                    For Each E As Integer In v.ListEq
                         If v.ContainsGeneralTypeEquation(1, E) Then
                             REFINDEX += 1
                             S += "Equation " & CStr(REFINDEX) & ": " & MOD_SoilEquationList.SoilEquationReferenceList.ReturnReferenceDescription(E) & vbCrLf
@@ -122,7 +122,7 @@ Module MOD_SoilStatisticReportGen
                 If v.ContainsGeneralTypeEquation(4) Then
                     S += vbCrLf
                     S += "Soil elasticity moduli determined in accordance with:" & vbCrLf
-                    For Each E In v.ListEq
+                    For Each E As Integer In v.ListEq
                         If v.ContainsGeneralTypeEquation(4, E) Then
                             REFINDEX += 1
                             S += "Equation " & CStr(REFINDEX) & ": " & MOD_SoilEquationList.SoilEquationReferenceList.ReturnReferenceDescription(E) & vbCrLf

@@ -46,7 +46,7 @@ Public Module MOD_UtilityDamageClassification
         ''' </summary>
         Public Shared Function ReturnFromTag(ByRef L As List(Of UtilityDamageClassification), ByRef TAG_TO_MATCH As String) As UtilityDamageClassification
             If L Is Nothing Then Return Nothing
-            For Each E In L
+            For Each E As UtilityDamageClassification In L
                 If E.TAG = TAG_TO_MATCH Then Return E
             Next
             Return Nothing
@@ -57,7 +57,7 @@ Public Module MOD_UtilityDamageClassification
         ''' </summary>
         Public Shared Function ReturnFromMaterialType(ByRef L As List(Of UtilityDamageClassification), ByRef MAT_TYPE_TO_MATCH As Integer) As List(Of UtilityDamageClassification)
             Dim R As New List(Of UtilityDamageClassification)
-            For Each E In L
+            For Each E As UtilityDamageClassification In L
                 If E.MAT_TYPE = MAT_TYPE_TO_MATCH Then R.Add(E)
             Next
             Return R
@@ -69,7 +69,7 @@ Public Module MOD_UtilityDamageClassification
         ''' </summary>
         Public Function ReturnApplicableProfile(ByRef DIAM As Double) As List(Of UtilityDamageProfile)
             Dim R As New List(Of UtilityDamageProfile)
-            For Each E In PROFS
+            For Each E As UtilityDamageProfile In PROFS
                 If E.DiamLim < 0 Then R.Add(E)
             Next
             '   FOR SIZE DEPENDENT, MATERIAL DEPENDENT TYPES OF PIPES (THAT ARE NOT AS THIN WALLED AS POLY, BRICK, ETC.)
@@ -554,7 +554,7 @@ Public Module MOD_UtilityDamageClassification
             Dim n As Integer = 0
             '********************************************************************************
             If L Is Nothing Then GoTo NXT
-            For Each E In L
+            For Each E As UtilityDamageClassification In L
                 ' IDs here start at 1, while profile and set IDs start at 0. The readers ignore ID
                 ' and rely on document order.
                 n = n + 1
@@ -626,7 +626,7 @@ NXT:
         End Sub
         Public Shared Sub ModifyUnits(ByRef L As List(Of UtilityDamageClassification), ByRef U As UnitConversion, ByVal DoRound As Boolean)
             If L Is Nothing Then Exit Sub
-            For Each E In L
+            For Each E As UtilityDamageClassification In L
                 E.ModifyUnits(U, DoRound)
             Next
         End Sub
@@ -667,7 +667,7 @@ NXT:
             w.WriteElementString("TAG", TAG)
             w.WriteElementString("DiamLim", DiamLim)
             Dim s As Integer = -1
-            For Each E In Me.Sets
+            For Each E As UtilityDamageProfileSet In Me.Sets
                 s = s + 1
                 E.WriteToXML(w, s, "UtilityDamageProfileSet")
             Next
@@ -695,7 +695,7 @@ NXT:
                 DiamLim *= U.D
                 If DoRound Then DiamLim = Math.Round(DiamLim, U.rD)
             End If
-            For Each E In Me.Sets
+            For Each E As UtilityDamageProfileSet In Me.Sets
                 E.ModifyUnits(U, DoRound)
             Next
         End Sub
@@ -932,7 +932,7 @@ NXT:
         Public Shared Function ReturnFromTag(ByRef L As List(Of UtilityDamageCost), ByRef TAG_TO_MATCH As String) As UtilityDamageCost
             If L Is Nothing Then Return Nothing
             If L.Count = 0 Then Return Nothing
-            For Each E In L
+            For Each E As UtilityDamageCost In L
                 If E.TAG = TAG_TO_MATCH Then Return E
             Next
             Return Nothing
@@ -943,7 +943,7 @@ NXT:
             If L Is Nothing Then Return -1
             If L.Count = 0 Then Return -1
             Dim n As Integer = -1
-            For Each E In L
+            For Each E As UtilityDamageCost In L
                 n = n + 1
                 If E.TAG = TAG_TO_MATCH Then Return n
             Next
@@ -974,7 +974,7 @@ NXT:
         Public Function CloneDpointList(ByRef L As List(Of Dpoint)) As List(Of Dpoint)
             If L Is Nothing Then Return Nothing
             CloneDpointList = New List(Of Dpoint)
-            For Each E In L
+            For Each E As Dpoint In L
                 ' Each entry is built as a new Dpoint, so the clone's tables hold their own
                 ' points.
                 CloneDpointList.Add(New Dpoint With {.X = E.X, .Y = E.Y})
@@ -1170,13 +1170,13 @@ NXT:
             MultiplyX(SizeCosts, Utemp)
         End Sub
         Public Sub MultiplyX(ByRef l As List(Of Dpoint), ByRef U As UnitConversion)
-            For Each E In l
+            For Each E As Dpoint In l
                 E.X *= U.L
                 E.X = Math.Round(E.X, 3)
             Next
         End Sub
         Public Sub MultiplyY(ByRef l As List(Of Dpoint), ByRef m As Double)
-            For Each E In l
+            For Each E As Dpoint In l
                 E.Y *= m
             Next
         End Sub
@@ -1188,7 +1188,7 @@ NXT:
             Dim n As Integer = -1
             '********************************************************************************
             If L Is Nothing Then GoTo NXT
-            For Each E In L
+            For Each E As UtilityDamageCost In L
                 n = n + 1
                 ' Nothing entries are skipped but n still advances, so IDs can have gaps. Readers
                 ' ignore ID.

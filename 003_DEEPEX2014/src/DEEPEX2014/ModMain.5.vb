@@ -49,6 +49,24 @@ Partial Module ModMain
     ''' Reads the next line of file nFILE into e, with the CrLf that LineInput strips put back, and
     ''' resets n to 0 so GetTextToCharNew scans the new line from its start.
     ''' </summary>
+    ''' <summary>vbCr as a Char, the form GetTextToCharNew takes.</summary>
+    Public Const cvbCr As Char = ChrW(13)
+    ''' <summary>
+    ''' The text of MyS after the nSkip-th SkipChar from Nstart (0-based), up to EndChar or the end;
+    ''' Nend is left just past it. "" with Nend = -1 when MyS has fewer SkipChar.
+    ''' </summary>
+    Function GetString_SkipChar(ByVal MyS As String, ByVal Nstart As Integer, ByVal SkipChar As Char, ByVal EndChar As Char, ByVal nSkip As Integer, ByRef Nend As Integer) As String
+        Dim n As Integer = Nstart
+        For k As Integer = 1 To nSkip
+            n = MyS.IndexOf(SkipChar, n)
+            If n < 0 Then Nend = -1 : Return ""
+            n += 1
+        Next
+        Dim e As Integer = MyS.IndexOf(EndChar, n)
+        If e < 0 Then e = MyS.Length
+        Nend = e + 1
+        Return MyS.Substring(n, e - n)
+    End Function
     Sub ReadFileLineAndResetN(ByRef e As String, ByRef nFILE As Integer, ByRef n As Integer)
         e = LineInput(nFILE) & vbCrLf
         n = 0

@@ -77,6 +77,27 @@ Partial Module Mod_Math
     Function Find_VALinBetweenX(ByVal x As Double, ByVal P1 As Dpoint, ByVal P2 As Dpoint) As Double
         Return Find_VALinBetweenX(x, P1.X, P1.Y, P2.X, P2.Y)
     End Function
+    Const pigreco As Double = Math.PI
+    ''' <summary>X at y on the line through P1 and P2 (P1.X when the line is level).</summary>
+    Function Find_xVALinBetweenY(ByVal y As Double, ByVal P1 As Dpoint, ByVal P2 As Dpoint) As Double
+        If P2.Y = P1.Y Then Return P1.X
+        Return P1.X + (y - P1.Y) * (P2.X - P1.X) / (P2.Y - P1.Y)
+    End Function
+    ''' <summary>
+    ''' The point of segment (x1, y1)-(x2, y2) where a value going linearly from V1 to V2 equals IV,
+    ''' into Xo, Yo. False, with the first point, when V1 = V2.
+    ''' </summary>
+    Function Find_InterValPoint(ByVal IV As Double, ByVal x1 As Double, ByVal y1 As Double, ByVal V1 As Double, ByVal x2 As Double, ByVal y2 As Double, ByVal V2 As Double, ByRef Xo As Double, ByRef Yo As Double) As Boolean
+        If V2 = V1 Then Xo = x1 : Yo = y1 : Return False
+        Dim t As Double = (IV - V1) / (V2 - V1)
+        Xo = x1 + t * (x2 - x1)
+        Yo = y1 + t * (y2 - y1)
+        Return True
+    End Function
+    ''' <summary>True when the two points are equal once rounded to nDigits decimals.</summary>
+    Function PointsMatch(ByVal P1 As Dpoint, ByVal P2 As Dpoint, ByVal nDigits As Integer) As Boolean
+        Return Math.Round(P1.X, nDigits) = Math.Round(P2.X, nDigits) And Math.Round(P1.Y, nDigits) = Math.Round(P2.Y, nDigits)
+    End Function
     ''' <summary>
     ''' Forward sibling of Find_VALatX_Reverse: walks the X-Y polyline from segment StartI1 (0 when
     ''' negative) and interpolates Y at Xi1 in the first segment containing it; the earlier segments

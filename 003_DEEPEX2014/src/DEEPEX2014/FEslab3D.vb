@@ -1,0 +1,4 @@
+Namespace DEEPEX2014
+Public Class FEslab3D
+End Class
+End Namespace
