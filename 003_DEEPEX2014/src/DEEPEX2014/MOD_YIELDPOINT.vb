@@ -709,7 +709,7 @@ Module MOD_YIELDPOINT
                 GetDisplacementsWithTimeStamp(MySiteInfo, SDate, EDate, s.NodeID, ParentSensorDBID)
             Else
                 DisplacementsReading = _
-                GetDisplacements(MySiteInfo, s.NodeID, ParentSensorDBID)
+                YieldPointApiAccess.GetDisplacements(MySiteInfo, s.NodeID, ParentSensorDBID)
             End If
 
             ' When the request yields nothing, existing readings are left as they are, apart from
