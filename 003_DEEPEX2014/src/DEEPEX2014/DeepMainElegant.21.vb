@@ -595,16 +595,16 @@ Partial Public Class DeepMainElegant
         ' update direction presusre belkow grade
 
         Select Case DS.Stages(SN).DriveType_PressuresBelowGrade
-            Case MOD_NYC_DEP.DRIVE_TYP_BELOW_EXC.NORMAL
+            Case DRIVE_TYP_BELOW_EXC.NORMAL
                 RibbonDrop_DR_BelowSub.Text = RBTM_DR_Below_Normal.Tag
                 RibbonDrop_DR_BelowSub.SmallImages.SetImage(Elegant.Ui.RibbonGroupState.Normal, RBTM_DR_Below_Normal.SmallImages.GetImage(RibbonGroupState.Normal))
-            Case MOD_NYC_DEP.DRIVE_TYP_BELOW_EXC.ACTIVE
+            Case DRIVE_TYP_BELOW_EXC.ACTIVE
                 RibbonDrop_DR_BelowSub.Text = RBTM_DR_Below_Ka.Tag
                 RibbonDrop_DR_BelowSub.SmallImages.SetImage(Elegant.Ui.RibbonGroupState.Normal, RBTM_DR_Below_Ka.SmallImages.GetImage(RibbonGroupState.Normal))
-            Case MOD_NYC_DEP.DRIVE_TYP_BELOW_EXC.ZERO
+            Case DRIVE_TYP_BELOW_EXC.ZERO
                 RibbonDrop_DR_BelowSub.Text = RBTM_DR_Below_Zero.Tag
                 RibbonDrop_DR_BelowSub.SmallImages.SetImage(Elegant.Ui.RibbonGroupState.Normal, RBTM_DR_Below_Zero.SmallImages.GetImage(RibbonGroupState.Normal))
-            Case MOD_NYC_DEP.DRIVE_TYP_BELOW_EXC.USER_SLOPEandPRES
+            Case DRIVE_TYP_BELOW_EXC.USER_SLOPEandPRES
                 RibbonDrop_DR_BelowSub.Text = RBTM_DR_Below_UserSlopes.Tag
                 RibbonDrop_DR_BelowSub.SmallImages.SetImage(Elegant.Ui.RibbonGroupState.Normal, RBTM_DR_Below_UserSlopes.SmallImages.GetImage(RibbonGroupState.Normal))
         End Select
@@ -1335,17 +1335,17 @@ Partial Public Class DeepMainElegant
 
             TOG_FR_OnClays1.Pressed = DS.Stages(SN).IncludeWallFrictionForClays
             Select Case DS.Stages(SN).WallBeamAnalysisType
-                Case MOD_Paratie_Options.BEAM_ANALYSIS_TYPE.BEAM_ON_ELASTIC_SP
+                Case BEAM_ANALYSIS_TYPE.BEAM_ON_ELASTIC_SP
 
                     DRP_BEAM_LEM.Text = BTN_LEM_Blum.Text
 
-                Case MOD_Paratie_Options.BEAM_ANALYSIS_TYPE.BEAM_ON_ELASTIC_SP_fhwa
+                Case BEAM_ANALYSIS_TYPE.BEAM_ON_ELASTIC_SP_fhwa
                     DRP_BEAM_LEM.Text = BTN_LEM_FHWA.Text
 
-                Case MOD_Paratie_Options.BEAM_ANALYSIS_TYPE.SIMPLE_SPAN_NEG
+                Case BEAM_ANALYSIS_TYPE.SIMPLE_SPAN_NEG
                     DRP_BEAM_LEM.Text = BTN_LEM_SIMPLE_SPAN_NEG.Text
 
-                Case MOD_Paratie_Options.BEAM_ANALYSIS_TYPE.CONT_SPAN_NEG
+                Case BEAM_ANALYSIS_TYPE.CONT_SPAN_NEG
                     DRP_BEAM_LEM.Text = BTN_LEM_CT_SHORING_MANUAL.Text
 
             End Select
@@ -1669,28 +1669,28 @@ Partial Public Class DeepMainElegant
             ' this block decides the final image and text. NYC_DEP is handled only in this block.
             ' The text is the tag followed by the word, with nothing inserted between them.
             Select Case S.DriveType_PressuresBelowGrade
-                Case MOD_NYC_DEP.DRIVE_TYP_BELOW_EXC.ACTIVE
+                Case DRIVE_TYP_BELOW_EXC.ACTIVE
                     RibbonDrop_DR_BelowSub.SmallImages.SetImage(Elegant.Ui.RibbonGroupState.Normal, RBTM_DR_Below_Ka.SmallImages.GetImage(RibbonGroupState.Normal))
                     RibbonDrop_DR_BelowSub.LargeImages.SetImage(Elegant.Ui.RibbonGroupState.Normal, RBTM_DR_Below_Ka.LargeImages.GetImage(RibbonGroupState.Normal))
                     STR_PROBLEM = "Active"
                     If LangNumber = 1 Then STR_PROBLEM = "Attiva"
-                Case MOD_NYC_DEP.DRIVE_TYP_BELOW_EXC.ZERO
+                Case DRIVE_TYP_BELOW_EXC.ZERO
                     RibbonDrop_DR_BelowSub.SmallImages.SetImage(Elegant.Ui.RibbonGroupState.Normal, RBTM_DR_Below_Zero.SmallImages.GetImage(RibbonGroupState.Normal))
                     RibbonDrop_DR_BelowSub.LargeImages.SetImage(Elegant.Ui.RibbonGroupState.Normal, RBTM_DR_Below_Zero.LargeImages.GetImage(RibbonGroupState.Normal))
                     STR_PROBLEM = "Zero"
                     If LangNumber = 1 Then STR_PROBLEM = "Zero"
-                Case MOD_NYC_DEP.DRIVE_TYP_BELOW_EXC.NORMAL
+                Case DRIVE_TYP_BELOW_EXC.NORMAL
                     RibbonDrop_DR_BelowSub.SmallImages.SetImage(Elegant.Ui.RibbonGroupState.Normal, RBTM_DR_Below_Normal.SmallImages.GetImage(RibbonGroupState.Normal))
                     RibbonDrop_DR_BelowSub.LargeImages.SetImage(Elegant.Ui.RibbonGroupState.Normal, RBTM_DR_Below_Normal.LargeImages.GetImage(RibbonGroupState.Normal))
                     STR_PROBLEM = "Normal"
                     If LangNumber = 1 Then STR_PROBLEM = "Normale"
 
-                Case MOD_NYC_DEP.DRIVE_TYP_BELOW_EXC.USER_SLOPEandPRES
+                Case DRIVE_TYP_BELOW_EXC.USER_SLOPEandPRES
                     RibbonDrop_DR_BelowSub.SmallImages.SetImage(Elegant.Ui.RibbonGroupState.Normal, RBTM_DR_Below_UserSlopes.SmallImages.GetImage(RibbonGroupState.Normal))
                     RibbonDrop_DR_BelowSub.LargeImages.SetImage(Elegant.Ui.RibbonGroupState.Normal, RBTM_DR_Below_UserSlopes.LargeImages.GetImage(RibbonGroupState.Normal))
                     STR_PROBLEM = "User pressure and slope"
 
-                Case MOD_NYC_DEP.DRIVE_TYP_BELOW_EXC.NYC_DEP
+                Case DRIVE_TYP_BELOW_EXC.NYC_DEP
                     RibbonDrop_DR_BelowSub.SmallImages.SetImage(Elegant.Ui.RibbonGroupState.Normal, BTN_BelowExcNYCDEP.SmallImages.GetImage(RibbonGroupState.Normal))
                     RibbonDrop_DR_BelowSub.LargeImages.SetImage(Elegant.Ui.RibbonGroupState.Normal, BTN_BelowExcNYCDEP.LargeImages.GetImage(RibbonGroupState.Normal))
                     STR_PROBLEM = "NYC DEP"

@@ -227,6 +227,7 @@ Partial Public Class DeepMainElegant
     ''' System.Timers.Timer raises Elapsed on a thread-pool thread every 1000 ms. Any UI work from
     ''' OnTimedEvent has to go through ChangeText.
     ''' </summary>
+    Private aTimer As System.Timers.Timer
     Private Sub SetTimer()
 
         aTimer = New System.Timers.Timer(1000)

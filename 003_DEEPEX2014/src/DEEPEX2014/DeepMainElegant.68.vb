@@ -143,7 +143,7 @@ Partial Public Class DeepMainElegant
         If pdens <= 0 Then pdens = 1
         Dim str1 As String = "100m2"
         ' Density is entered per 100 m2, or per 1000 ft2 in imperial projects.
-        If Project3D.GeneralInfo.UnitSystem = UnitSystemTypes.Imperial Then str1 = "1000ft2"
+        If Project3D.GeneralInfo.UnitSystem = eUnitSystem.Imperial Then str1 = "1000ft2"
         Dim frm6 As New FRM_GenericInput("Population density/" & str1, "Enter population density", pdens)
 
         ' Cancelling the dialog leaves the stored density, the source points and the route flag

@@ -100,7 +100,7 @@ Partial Public Class FRM_3DAnchors
             ' Points the shared dbRef at the project database before the model update calls below.
             DeepExLink.DeepExEntity.dbRef = Project3D.DxLinkWrap.internalProject.GlobalProjectDB
             Project3D.UpdateSupportsInModel(False)
-            Project3D.update3DFEM(MOD_SofTarZstages.ZoneTypes.TieBack)
+            Project3D.update3DFEM(ZoneTypes.TieBack)
         End If
 
         ' Set again on every exit path, whether the dialog was confirmed or cancelled.
@@ -211,7 +211,7 @@ Partial Public Class FRM_3DAnchors
             Anchor3D.RemoveAnchorsThatAreNotAttached(A3, Project3D)
 
             Project3D.UpdateSupportsInModel(False)
-            Project3D.update3DFEM(MOD_SofTarZstages.ZoneTypes.TieBack)
+            Project3D.update3DFEM(ZoneTypes.TieBack)
         End If
 
     End Sub

@@ -3,8 +3,8 @@ Namespace DEEPEX2014
 ''' Edits the soil change commands of a design section (DesignSection.Soil_Changes): which soil,
 ''' which property (SOIL_CHANGE.VAR: 0 gd, 1 g', 2 gw, 3 c', 4 friction, 5 KaP, 6 KpP, 7 Emult,
 ''' 8 Su, 9 Eu, 10 Kwu, 11 drained, 12 undrained, 13 vertical permeability), the new value and
-''' the stages from and to which it applies. MyChoice &gt;= 0 adds a new command for that property
-''' starting at stage MyN; ID &gt;= 0 selects that existing command. The constructor shows the
+''' the stages from and to which it applies. MyChoice &gt; 0 adds a row for that property starting
+''' at stage MyN (0 opens the list only); ID &gt;= 0 selects that existing command. The constructor shows the
 ''' dialog; on OK the section's commands are replaced by the grid's (GetValues True).
 ''' </summary>
 Partial Public Class FRM_ChangeCommand
@@ -42,8 +42,8 @@ Partial Public Class FRM_ChangeCommand
         Next
         If ID >= 0 AndAlso ID < DS.Soil_Changes.Count Then
             DGR.CurrentCell = DGR(2, ID)
-        ElseIf MyChoice >= 0 AndAlso MyChoice < VarNames.Length Then
-            Dim r As Integer = DGR.Rows.Add(SoilNames(0), VarNames(MyChoice), 0, Math.Max(MyN, 0), lastStage)
+        ElseIf MyChoice > 0 AndAlso MyChoice < VarNames.Length Then
+            Dim r As Integer = DGR.Rows.Add(SoilNames(0), VarNames(MyChoice), "", Math.Max(MyN, 0), lastStage)
             DGR.CurrentCell = DGR(0, r)
         End If
         Me.ShowDialog()
@@ -53,7 +53,9 @@ Partial Public Class FRM_ChangeCommand
             If R.IsNewRow Then Continue For
             Dim iSoil As Integer = SoilNames.IndexOf(CStr(R.Cells(0).Value))
             Dim iVar As Integer = Array.IndexOf(VarNames, CStr(R.Cells(1).Value))
+            ' A row without soil, property or value (drained/undrained need none) is not a command and is dropped.
             If iSoil < 0 OrElse iVar < 0 Then Continue For
+            If Trim(CStr(If(R.Cells(2).Value, ""))) = "" AndAlso iVar <> 11 AndAlso iVar <> 12 Then Continue For
             Dim SC As MOD_PARATIE.SOIL_CHANGE = TryCast(R.Tag, MOD_PARATIE.SOIL_CHANGE)
             If SC Is Nothing Then SC = New MOD_PARATIE.SOIL_CHANGE
             SC.Soil_Index = iSoil

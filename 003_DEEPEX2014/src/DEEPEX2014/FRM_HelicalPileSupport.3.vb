@@ -304,7 +304,7 @@ Partial Public Class FRM_HelicalPileSupport
         Try
             ValidatePositiveNumber(sender)
             Dim myNumber As Double = CDbl(sender.Text)
-            If Project3D.DesignSections(nSectionCur).MyInfo.UnitSystem = TheUnits.English Then
+            If Project3D.DesignSections(nSectionCur).MyInfo.UnitSystem = eUnitSystem.English Then
                 ' Answering No keeps the smaller spacing. The value is only suggested, never
                 ' forced.
                 If myNumber < 5 Then
@@ -344,7 +344,7 @@ Partial Public Class FRM_HelicalPileSupport
             strCaption = MyProgName + ":  Warning"
             ' LangNumber 1 switches the caption and message to Italian.
             If LangNumber = 1 Then strCaption = MyProgName + ":  Avviso"
-            If Project3D.DesignSections(nSectionCur).MyInfo.UnitSystem = TheUnits.English Then
+            If Project3D.DesignSections(nSectionCur).MyInfo.UnitSystem = eUnitSystem.English Then
                 If myNumber < 5 Then
                     strMyMsg = "NOTE: Typical pile free lengths >= 5 ft " + vbCrLf
                     strMyMsg += "Do you want to use 5 ft?"
@@ -390,7 +390,7 @@ Partial Public Class FRM_HelicalPileSupport
             Dim strMyMsg, strCaption As String
             strCaption = MyProgName + ":  Warning"
             If LangNumber = 1 Then strCaption = MyProgName + ":  Avviso"
-            If Project3D.DesignSections(nSectionCur).MyInfo.UnitSystem = TheUnits.English Then
+            If Project3D.DesignSections(nSectionCur).MyInfo.UnitSystem = eUnitSystem.English Then
                 If myNumber < 5 Then
                     strMyMsg = "NOTE: Typical external casing lengths >= 5 ft " + vbCrLf
                     strMyMsg += "Do you want to use 5 ft?"

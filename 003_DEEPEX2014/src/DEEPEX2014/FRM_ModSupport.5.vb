@@ -810,7 +810,7 @@ Partial Public Class FRM_ModSupport
 
         ' This reads MySP.Type, not the Type argument. A raker with no end wall that is tied to a
         ' heel block hides Lfix and shows the heel block panel.
-        If MySP.Type = ModSupports.TypeSupport.Raker Then
+        If MySP.Type = TypeSupport.Raker Then
             If MySP.WallIndexEnd < 0 Then
                 If MySP.IsConnectedToHeelBlock And MySP.HeelBlockConnectionIndex >= 0 Then
                     Me.PAN_HeelBlock.Visible = True

@@ -19,6 +19,39 @@ Imports Elegant.Ui
 
 Namespace DEEPEX2014
 Partial Public Class FRM_QuickCalcOptions
+    ''' <summary>
+    ''' The option pages, as the OptionSelect numbers callers pass (6 settlement, 7/8 the PARATIE
+    ''' pair, 19 basal, 25 adaptive drive pressure), in the order this form lists them.
+    ''' </summary>
+    Public Enum SECTION_OPTIONS
+        Section_Option_TrapezoidPressureOptions = 0
+        Section_Option_PeckFHWA = 1
+        Section_Option_FHWA_HEXC = 2
+        Section_Option_2StepPress = 3
+        Section_Option_PassiveFS = 4
+        Section_Option_User_EQ_Input = 5
+        Section_Option_Settlement = 6
+        Section_Option_Paratie_Coefficients = 7
+        Section_Option_Paratie_Elastic = 8
+        Section_Option_Statistical = 9
+        Section_Option_Paratie_ActPass_Code = 10
+        Section_Option_Paratie_Project_OPTIONS = 11
+        Section_Option_Caquot_Reduction = 12
+        Section_Option_Passive_Equation = 13
+        Section_Option_User_EQ_Pressures = 14
+        Section_Option_SLOPE_STABILITY_CODES = 15
+        Section_Option_KPLimit = 16
+        Section_Option_WedgeSettings = 17
+        Section_Slope_Design_Approaches = 18
+        Section_BasalFS_Option = 19
+        Section_Option_FS_TOE = 20
+        Section_Option_AdvancedNonLinear = 21
+        Section_Option_SLOPE_STABILITY_LAYERLINES = 22
+        Section_Option_NEGATIVE_MOMENTS = 23
+        Section_Option_OpenSees = 24
+        Drive_Pressure_Adaptive = 25
+        FHWA_PECK_CLAY = 26
+    End Enum
     Inherits Form
 
     Private Sub Update_CalcForm(ByVal MyST As MOD_StageClass.Stage, ByVal nDES As Integer, ByVal MyN As Integer)

@@ -202,7 +202,7 @@ Partial Public Class FRM_QuickWall
                 ' Headroom is 10 in metric, 3 in other unit systems.
                 Dim maxwallB As Double = 10
 
-                If PrjTemp.GeneralInfo.UnitSystem > USunit.metric Then maxwallB = 3
+                If PrjTemp.GeneralInfo.UnitSystem > eUnitSystem.metric Then maxwallB = 3
 
                 If PrjTemp.DesignSections(nDSV).Staging(nW1).MyWall.Top > PrjTemp.DesignSections(nDSV).ProjectInfo.Top + maxwallB Then
 

@@ -161,17 +161,17 @@ Partial Public Class FRM_SensorCollection
         ' before matching. An index that matches no case hides all three panels.
         Select Case Me.CBX_CONNECTION_TYPE.SelectedIndex - 1 'we do -1 because the first entry of the list is none
 
-            Case channel_specification.CONNECTION_TYPE.None
+            Case CONNECTION_TYPE.None
                 ' No connection and a local file both use the file panel.
                 FLAG_ACCESS_FILE = True
 
-            Case channel_specification.CONNECTION_TYPE.LOCAL_FILE
+            Case CONNECTION_TYPE.LOCAL_FILE
                 FLAG_ACCESS_FILE = True
 
-            Case channel_specification.CONNECTION_TYPE.AGD3000
+            Case CONNECTION_TYPE.AGD3000
                 FLAG_ACCESS_PASS = True
 
-            Case channel_specification.CONNECTION_TYPE.Yieldpoint
+            Case CONNECTION_TYPE.Yieldpoint
                 FLAG_ACCESS_PASS = True
                 FLAG_YIELDPOINT_TYP = True
 

@@ -135,7 +135,7 @@ Inherits System.Windows.Forms.Form
         Dim def1st = 2.5
         Dim defoff = 1.5
 
-        If Project3D.GeneralInfo.UnitSystem = UnitSystems.English Then
+        If Project3D.GeneralInfo.UnitSystem = eUnitSystem.English Then
             defexc = 50.0
             defemb = 6.0
             def1st = 8.0
@@ -175,7 +175,7 @@ Inherits System.Windows.Forms.Form
         Dim toeN = 2.5
         Dim df1 = 1.5
 
-        If Project3D.GeneralInfo.UnitSystem = UnitSystems.English Then
+        If Project3D.GeneralInfo.UnitSystem = eUnitSystem.English Then
             Dft = 50.0
             Dinc = 6
             toeN = 8
@@ -295,7 +295,7 @@ Inherits System.Windows.Forms.Form
                         ' 6.3 gives 5.
                         P3.RT_WallSections(iPA).B = Math.Round(0.8 * hForm, 0)
 
-                        If DS.ProjectInfo.UnitSystem = UnitSystems.English Then
+                        If DS.ProjectInfo.UnitSystem = eUnitSystem.English Then
                             P3.RT_WallSections(iPA).Tt = 5
                             P3.RT_WallSections(iPA).Th = 5
                         Else
@@ -356,7 +356,7 @@ Inherits System.Windows.Forms.Form
                         P3.RT_WallSections(iPA).Type = MOD_RT_WALL.PreCastWallShapes.Cantilever
                         P3.RT_WallSections(iPA).B = Math.Round(0.8 * hForm, 0)
 
-                        If DS.ProjectInfo.UnitSystem = UnitSystems.English Then
+                        If DS.ProjectInfo.UnitSystem = eUnitSystem.English Then
                             P3.RT_WallSections(iPA).Tt = 5
                             P3.RT_WallSections(iPA).Th = 5
                         Else

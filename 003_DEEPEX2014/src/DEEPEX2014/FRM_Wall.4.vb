@@ -33,7 +33,7 @@ Partial Public Class FRM_Wall
 
         ' The T-panel reinforcement group is shown and enabled only for the normal and inverted T
         ' diaphragm wall classes.
-        If W1.WallTypeClassIndex = MOD_WallTypeClass.WALL_TYPE_T_Diaphragm_wall Or W1.WallTypeClassIndex = MOD_WallTypeClass.WALL_TYPE_T_Diaphragm_wall_Inverted Then
+        If W1.WallTypeClassIndex = MOD_WallTypeCodes.WALL_TYPE_T_Diaphragm_wall Or W1.WallTypeClassIndex = MOD_WallTypeCodes.WALL_TYPE_T_Diaphragm_wall_Inverted Then
             GRB_TpanelReinf.Visible = True
             GRB_TpanelReinf.Enabled = True
         Else

@@ -188,9 +188,9 @@ Partial Public Class FRM_Wall
             ' depending on whether they are filled with concrete.
             If MyW1(nLST).Beam.Type = Profile_Types.SPTCG Then
                 If MyW1(nLST).FillWConcrete = False Then
-                    PBX_WallType.Image = ImageList1.Images(Me.WALL_TYPE_SecantPile_Steel_SingleChannel)
+                    PBX_WallType.Image = ImageList1.Images(WALL_TYPE_SecantPile_Steel_SingleChannel)
                 Else
-                    PBX_WallType.Image = ImageList1.Images(Me.WALL_TYPE_TangentPile_ReinforcedConcrete)
+                    PBX_WallType.Image = ImageList1.Images(WALL_TYPE_TangentPile_ReinforcedConcrete)
                 End If
 
             End If

@@ -137,7 +137,7 @@ Partial Public Class FRM_linings
             Else 'REINFORCED BEAM!
                 ' The recalculation applies only to a channel section with the concrete-fill box
                 ' checked.
-                If (MyW1(nLST).Beam.Type = DEEPEX_Steel_Sections.enumSteelSectionType.STEELBEAM_CHANNEL) And (Me.CHK_FillConc.Checked = True) Then
+                If (MyW1(nLST).Beam.Type = MOD_SteelBeams.SteelBeam.enumSteelSectionType.STEELBEAM_CHANNEL) And (Me.CHK_FillConc.Checked = True) Then
 
                     If UseReinfBeam Then
                         Dim MsgText As String = "Would you like to recalculate structural properties?"

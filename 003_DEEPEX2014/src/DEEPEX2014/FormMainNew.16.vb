@@ -19,8 +19,7 @@ Partial Public Class FormMainNew
     ''' <summary>
     ''' Fills one ByRef index array for each item kind and returns True when the combined count
     ''' below is at least 1. Each detector writes from index 0 and leaves its array untouched on a
-    ''' miss, so callers pass Nothing to avoid stale indices. LST_TRAINS is only read here, never
-    ''' filled.
+    ''' miss, so callers pass Nothing to avoid stale indices.
     ''' </summary>
     Private Function DetectMultipleItems(ByRef LST_PL() As Integer, ByRef LST_PR() As Integer,
                                 ByRef LST_L() As Integer, ByRef LST_S() As Integer, ByRef LST_SP() As Integer, ByRef LST_F() As Integer, ByRef LST_ML() As Integer, ByRef LST_PRES() As Integer, ByRef LST_TRAINS() As Integer, ByRef LST_TUNNELS As List(Of Integer),
@@ -60,7 +59,7 @@ Partial Public Class FormMainNew
 
         DetectMultiplePrescribedLoads(LST_PRES, P3)
 
-        DetectTrainsPixel(LST_F, ST, MouseCur.X, MouseCur.Y, P3.DesignSections(nSectionCur), False)
+        DetectTrainsPixel(LST_TRAINS, ST, MouseCur.X, MouseCur.Y, P3.DesignSections(nSectionCur), False)
 
         LST_TUNNELS = TunnelInstance.ReturnDetectedTunnelList(MouseCur.X, MouseCur.Y, P3.DesignSections(nSectionCur).TunnelInstances)
 

@@ -51,4 +51,37 @@ Partial Module MOD_3D_Project
         US_Metric = 2
     End Enum
 End Module
+Partial Module MOD_3D_Project
+    Public Enum ConstructionEventsModes
+        TiebackAnchor
+        Strut
+        DiaphragmElements
+        WallPolygons
+        WallItems
+    End Enum
+    Public Enum eConnectionType
+        WALER
+        NODE
+    End Enum
+    Public Enum eStrutDirection
+        SHORESTRUT
+        STRUTPLUN
+        TIERBACK
+    End Enum
+    Public Enum eMode
+        TAG_WaleSeg
+    End Enum
+    Public Enum UnitSystemEnu
+        METRIC_KN_m_degC
+    End Enum
+    Public Enum StructuralConnectTypes3D
+        DDiaphragmWallOpening
+    End Enum
+    Public Enum ListManager
+        GetListOfTags
+    End Enum
+    Public Enum Excav3DType
+        Perimeter
+    End Enum
+End Module
 End Namespace

@@ -474,7 +474,7 @@ Partial Module MOD_BIM_JSON_Export
             ' becomes 0.3048. CF carries the same factor for thickness.
             Dim convDX As Double = P3.GeneralInfo.ConvDX
 
-            If P3.GeneralInfo.UnitSystem = MOD_ENUMS.UnitSystem.Imperial Then
+            If P3.GeneralInfo.UnitSystem = eUnitSystem.Imperial Then
                 CF = 0.3048 ' Feet to meters
                 convDX = convDX * 0.3048
             End If

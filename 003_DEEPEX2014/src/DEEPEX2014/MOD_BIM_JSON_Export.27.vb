@@ -38,7 +38,7 @@ Partial Module MOD_BIM_JSON_Export
                 ' Excavations start at index 1 because index 0 is the ground solid.
                 For i As Integer = 1 To P3.Surfaces3D.Count - 1
                     Dim excavationSurface As Surface3D = P3.Surfaces3D(i)
-                    If excavationSurface.Type = SURFACE_TYPE.EXCAVATION Then
+                    If excavationSurface.Type = Surface3D.Surface3Dtype.EXCAVATION Then
                         Dim solids As List(Of ExcavationSolid) = CreateExcavationSolidsForBoolean(P3, excavationSurface, i, globalEntityId, convL, maxStageIndex, output)
                         excavationSolids.AddRange(solids)
                     End If
@@ -103,7 +103,7 @@ Partial Module MOD_BIM_JSON_Export
             For surfaceIndex As Integer = 1 To P3.Surfaces3D.Count - 1
                 Dim surface As Surface3D = P3.Surfaces3D(surfaceIndex)
 
-                If surface.Type = SURFACE_TYPE.EXCAVATION Then
+                If surface.Type = Surface3D.Surface3Dtype.EXCAVATION Then
                     Dim excavationOutput As String = ExportSingleExcavationSurface(P3, surface, surfaceIndex, globalEntityId, subContextId, storeyPlacementId, allExcavationIds, convL, maxStageIndex)
                     If Not String.IsNullOrEmpty(excavationOutput) Then
                         output.Append(excavationOutput)

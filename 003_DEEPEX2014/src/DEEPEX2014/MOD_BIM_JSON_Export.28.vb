@@ -92,7 +92,7 @@ Partial Module MOD_BIM_JSON_Export
                     ' OffsetY stays 0, so the plate is centred on the wall axis.
                     Case 0
 
-                    Case CType(WallSectionLagging.GeneralLagPositionEN.OverBeam, Integer)
+                    Case CType(GeneralLagPositionEN.OverBeam, Integer)
                         If Wtypeclass.UsesSteelBeam Then
                             If w.Beam.Type = BeamClass.TypeEN.Universal Or w.Beam.Type = BeamClass.TypeEN.UC Then
                                 o.OffsetY = (w.Beam.D - 2 * w.Beam.tf) * ConvDX / 2
@@ -107,7 +107,7 @@ Partial Module MOD_BIM_JSON_Export
                         End If
                         o.OffsetY += -o.t / 2
 
-                    Case CType(WallSectionLagging.GeneralLagPositionEN.BelowBeam, Integer)
+                    Case CType(GeneralLagPositionEN.BelowBeam, Integer)
                         If Wtypeclass.UsesSteelBeam Then
                             If w.Beam.Type = BeamClass.TypeEN.Universal Or w.Beam.Type = BeamClass.TypeEN.UC Then
                                 o.OffsetY = w.Beam.D * ConvDX / 2
@@ -128,7 +128,7 @@ Partial Module MOD_BIM_JSON_Export
                     ' Unlike the branch above, these offsets use full D, W or tf rather than
                     ' halves and add no half thickness. BelowBeam is the exception and subtracts
                     ' the full thickness.
-                    Case CType(WallSectionLagging.GeneralLagPositionEN.FrontBeforeBegin, Integer)
+                    Case CType(GeneralLagPositionEN.FrontBeforeBegin, Integer)
                         If Wtypeclass.UsesSteelBeam Then
                             If w.Beam.Type = BeamClass.TypeEN.Universal Or w.Beam.Type = BeamClass.TypeEN.UC Then
                                 o.OffsetY = w.Beam.D * ConvDX
@@ -140,7 +140,7 @@ Partial Module MOD_BIM_JSON_Export
                             o.OffsetY = w.W * convL
                         End If
 
-                    Case CType(WallSectionLagging.GeneralLagPositionEN.FrontAfterBegin, Integer)
+                    Case CType(GeneralLagPositionEN.FrontAfterBegin, Integer)
                         If Wtypeclass.UsesSteelBeam Then
                             If w.Beam.Type = BeamClass.TypeEN.Universal Or w.Beam.Type = BeamClass.TypeEN.UC Then
                                 o.OffsetY = (w.Beam.D - w.Beam.tf) * ConvDX
@@ -157,7 +157,7 @@ Partial Module MOD_BIM_JSON_Export
 
                     Case 0
 
-                    Case CType(WallSectionLagging.GeneralLagPositionEN.OverBeam, Integer)
+                    Case CType(GeneralLagPositionEN.OverBeam, Integer)
                         If Wtypeclass.UsesSteelBeam Then
                             If w.Beam.Type = BeamClass.TypeEN.Universal Or w.Beam.Type = BeamClass.TypeEN.UC Then
                                 o.OffsetY = w.Beam.tf * ConvDX
@@ -172,7 +172,7 @@ Partial Module MOD_BIM_JSON_Export
                         End If
                         o.OffsetY += 0
 
-                    Case CType(WallSectionLagging.GeneralLagPositionEN.BelowBeam, Integer)
+                    Case CType(GeneralLagPositionEN.BelowBeam, Integer)
                         If Wtypeclass.UsesSteelBeam Then
                             If w.Beam.Type = BeamClass.TypeEN.Universal Or w.Beam.Type = BeamClass.TypeEN.UC Then
                                 o.OffsetY = 0

@@ -243,7 +243,7 @@ Partial Module MOD_BIM_JSON_Export
 
             ' Calculate unit conversions
             Dim convDX As Double = P3.GeneralInfo.ConvDX
-            If P3.GeneralInfo.UnitSystem = Core_DEEPEX_UnitSystemEnum.Imperial Then
+            If P3.GeneralInfo.UnitSystem = eUnitSystem.Imperial Then
                 scaleFactor = 0.3048 ' Imperial to metric
                 convDX *= 0.3048
             End If

@@ -335,7 +335,7 @@ Partial Module MOD_BIM_JSON_Export
             End If
 
             Dim convDX = P3.GeneralInfo.ConvDX
-            If P3.GeneralInfo.UnitSystem = Enum_UnitSystem.English Then
+            If P3.GeneralInfo.UnitSystem = eUnitSystem.English Then
                 ' For English units, the conversion factor is multiplied by 0.3048 (feet to
                 ' metres).
                 convDX *= 0.3048
@@ -427,7 +427,7 @@ Partial Module MOD_BIM_JSON_Export
             ' for metric projects and becomes 0.3048 for English units.
             Dim convL As Double = P3.GeneralInfo.ConvDX
             Dim convDX As Double = 1.0
-            If P3.GeneralInfo.UnitSystem = Enum_UnitSystem.English Then convL *= 0.3048 : convDX = 0.3048
+            If P3.GeneralInfo.UnitSystem = eUnitSystem.English Then convL *= 0.3048 : convDX = 0.3048
 
             ' This is reset first so callers see 0 whenever no element is written.
             walerId = 0

@@ -65,6 +65,7 @@ Partial Module MOD_BoreholeLogTemplate
         ''' needs at least one stored template. The match is returned by reference, not copied, so
         ''' edits to it change the stored template.
         ''' </summary>
+        Public Shared BoreholeTemplates As New List(Of BoreholeLogTemplate)
         Public Shared Function ReturnTemplateByTag(ByRef MyTag As String, ByVal optionReturnBaseIfNoMatch As Boolean) As BoreholeLogTemplate
             For Each T As BoreholeLogTemplate In BoreholeTemplates
                 If MyTag <> "" Then If T.Tag = MyTag Then Return T

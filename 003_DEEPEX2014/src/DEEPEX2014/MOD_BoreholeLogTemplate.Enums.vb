@@ -34,4 +34,33 @@ Partial Module MOD_BoreholeLogTemplate
         BOTTOMA
     End Enum
 End Module
+Partial Module MOD_BoreholeLogTemplate
+    Public Enum eGeotechTestText
+        SatirationRationConsolidation
+        CompressionRatioConsolidation
+        InitialDryDensityConsolidation
+        FinalDryDensityConsolidation
+        RecompressionRatioConsolidation
+        SolidDensityGeotech
+        SampleGeotech2
+    End Enum
+    Public Enum eGeotechTestSubType
+        WaterContentGeotech
+        DryDensityGeotech
+        ShearStrengthGeotech
+        StrainAtFailureGeotech
+        ConfiningPressureConsolidation
+        VoidRatioGeotech
+    End Enum
+    Public Enum eSubSampleTextType
+        AtterbergLimitsAndUSCSPos
+        Description
+    End Enum
+    Public Enum eSubSampleColumnTextType
+        LL
+        PL
+        PI
+        Description
+    End Enum
+End Module
 End Namespace

@@ -7,4 +7,9 @@ Partial Module MOD_Buildings
         ON_INVERT
     End Enum
 End Module
+Partial Module MOD_Buildings
+    Public Enum FootingShapes
+        MAT_Rectangular
+    End Enum
+End Module
 End Namespace

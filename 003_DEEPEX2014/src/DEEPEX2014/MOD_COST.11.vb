@@ -285,7 +285,7 @@ Partial Module MOD_COST
                                        ByRef P3 As Project3D_Deep) As Double
 
         Dim Lsup As Double
-        If SP.Type = GlobalVariables.SupportType.TiebackWall Then
+        If SP.Type = MOD_Supports.SupportType.TiebackWall Then
             Lsup = Calculate_TiebackRock_L(B, SP.Lfree, SP.Lfix, SP.Z, SP.Angle, MyI, P3)
         End If
 
@@ -470,7 +470,7 @@ Partial Module MOD_COST
             ' Both struts and helical anchors are counted here, using the same install count rule
             ' as the tiebacks.
             For i = 0 To nr
-                If SP(i).Type = GlobalVariables.SupportType.Strut Or SP(i).Type = GlobalVariables.SupportType.HelicalAnchor Then
+                If SP(i).Type = MOD_Supports.SupportType.Strut Or SP(i).Type = MOD_Supports.SupportType.HelicalAnchor Then
                     If nc > 0 And MyN > 0 Then
                         If SP(i).IsActive(0) Then
                             isActive(i) = 1
@@ -849,12 +849,12 @@ Partial Module MOD_COST
         End If
 
         Select Case WS.Type
-            Case GlobalVariables.DesignWaleType.WB
+            Case DesignWaleType.WB
                 Concrete_volume = WS.BM.A
                 If WS.UseMultipleBeams Then
                     Concrete_volume *= Math.Max(WS.nBeams, 1)
                 End If
-            Case GlobalVariables.DesignWaleType.Slab
+            Case DesignWaleType.Slab
                 Steel_Area = WS.SL.A
         End Select
 
@@ -869,7 +869,7 @@ Partial Module MOD_COST
 
 
         Select Case WS.Type
-            Case GlobalVariables.DesignWaleType.Slab
+            Case DesignWaleType.Slab
 
                 Dim SP_Ast, S_SRebar, Vshear, HP As Double
                 SP_Ast = Slab_LongArea(WS.SL, False)
@@ -916,7 +916,7 @@ Partial Module MOD_COST
             nc = SP(0).IsActive.GetUpperBound(0)
             ' Iarea is the slab install count, using the same rule as the anchors and struts.
             For i = 0 To nr
-                If SP(i).Type = GlobalVariables.SupportType.Slab Then
+                If SP(i).Type = MOD_Supports.SupportType.Slab Then
                     If nc > 0 And MyN > 0 Then
                         If SP(i).IsActive(0) Then
                             Iarea(i) = 1

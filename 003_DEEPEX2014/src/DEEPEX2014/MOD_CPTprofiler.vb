@@ -448,7 +448,7 @@ Module MOD_CPTprofiler
 						' c and Su are divided by the project's conversion factor.
 						CPI.SL.c *= (1 / MyI.ConvC)
 						CPI.SL.Su *= (1 / MyI.ConvC)
-						CPI.SL.Model = DEEPEX_fem.ConstitutiveModel.Undefined
+						CPI.SL.Model = ConstitutiveModel.Undefined
 						CPI.SL.SpringType = CPI.SL.SpringType
 						CPI.SL.rEur = 3
 						'

@@ -13,4 +13,10 @@ Partial Module MOD_ConcreteCode
         End Enum
     End Class
 End Module
+Partial Module MOD_ConcreteCode
+    Public Enum SimpleSectionTypes
+        SectionRectangular_Type
+        SectionCircular_Type
+    End Enum
+End Module
 End Namespace

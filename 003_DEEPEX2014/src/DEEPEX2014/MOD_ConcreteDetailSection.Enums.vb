@@ -11,4 +11,17 @@ Partial Module MOD_ConcreteDetailSection
         I_InvRot
     End Enum
 End Module
+Partial Module MOD_ConcreteDetailSection
+    Public Enum CodeGeneralType
+        AS_3600_2018
+    End Enum
+End Module
+Partial Module MOD_ConcreteDetailSection
+    Public Enum BeamTypes
+        CBEAM
+        HBEAM
+        HOLLOWTUBE
+        Pipe
+    End Enum
+End Module
 End Namespace

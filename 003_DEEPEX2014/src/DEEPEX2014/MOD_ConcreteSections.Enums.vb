@@ -80,4 +80,10 @@ Partial Module MOD_ConcreteSections
         rectangle
     End Enum
 End Module
+Partial Module MOD_ConcreteSections
+    Public Enum InterfaceAdditionalFunctions
+        copyPositionedSteelBeam
+        CalculateSteelbeamPipe
+    End Enum
+End Module
 End Namespace

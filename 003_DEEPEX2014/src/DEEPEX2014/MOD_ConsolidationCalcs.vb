@@ -17,7 +17,7 @@ Module MOD_ConsolidationCalcs
             c.eo = eo
 
             Dim gw As Double = 62.4
-            If MyI.UnitSystem > SupportedUnitSystems.English Then
+            If MyI.UnitSystem > eUnitSystem.English Then
                 gw = 10 * DetermineUnitConvertor(2, MyI.UnitSystem).g
             End If
 
@@ -58,7 +58,7 @@ Module MOD_ConsolidationCalcs
 
         Shared Function SampleInitVolume(ByRef c As ConsolidationRawData, ByRef MyI As MODprojectInfo.ProjectInformation) As Double
             Dim ans As Double
-            If MyI.UnitSystem = SupportedUnitSystems.English Then
+            If MyI.UnitSystem = eUnitSystem.English Then
                 ' Cubic millimetres times 1E-09 gives cubic metres.
                 ans = c.Height_mm * Math.PI * c.Diameter_mm ^ 2 / 4 * 1.0E-09
                 ' Converts cubic metres to cubic feet.
@@ -127,7 +127,7 @@ Module MOD_ConsolidationCalcs
             ans = w_grams / 454
 
             If MyI.UnitSystem > _
-          SupportedUnitSystems.English Then
+          eUnitSystem.English Then
                 ans = ans * DetermineUnitConvertor(1, MyI.UnitSystem).g
             End If
 

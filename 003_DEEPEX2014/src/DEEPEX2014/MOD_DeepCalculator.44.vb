@@ -406,7 +406,7 @@ Partial Module MOD_DeepCalculator
         End If
 
         UseHydro = True
-        If Not ST.Water.Mode = MOD_WaterClass.Water_Option.Hydrostatic Then UseHydro = False
+        If Not ST.Water.Mode = Water_Option.Hydrostatic Then UseHydro = False
         ' Elevations are compared at three decimals, so a water level equal to the excavation node
         ' within rounding counts as at or below it. The hydrostatic form is then used even when
         ' the stage water mode is not hydrostatic.

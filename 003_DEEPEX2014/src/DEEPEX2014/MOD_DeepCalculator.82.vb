@@ -297,7 +297,7 @@ Partial Module MOD_DeepCalculator
                 'do for each stage
                 For MyN As Integer = 0 To DS.GetNumberOfStages
                     ' The groundwater mode of wall 0 decides for the whole section.
-                    If DS.Staging(0).S(MyN).Water.Mode = GwModes.FlowNet Then
+                    If DS.Staging(0).S(MyN).Water.Mode = WaterModes.FlowNet Then
                         Call DS.Return_TempUserCode(MyN, SoilCodeIndex1, tempcode)
                         Try
                             ' The flag is cleared before the calculation, so a failure leaves it

@@ -664,9 +664,9 @@ Partial Module MOD_DeepCalculator
                         End If
                         Dim DT_max_range As Double
                         Select Case ST.SoilReinforcementOpts.STIFFNESS_PRESS_OPTION
-                            Case CLS_SoilReinforcement.StiffnessPressureOptions.Allen_Horiz_Pressure
+                            Case StiffnessPressureOptions.Allen_Horiz_Pressure
                                 DT_max_range = MSE_Dtmax(L2 - EL_Top, hbyZ_depth_with_Batter, 0.12, MyXML)
-                            Case CLS_SoilReinforcement.StiffnessPressureOptions.Allen_diagram_ver11_2020
+                            Case StiffnessPressureOptions.Allen_diagram_ver11_2020
                                 ' Depth ratio below L2 over the height L3. L2 10, bottom 0 and a
                                 ' layer at 6 give 0.4.
                                 Dim Vt1cr = (L2 - EL_Top) / L3

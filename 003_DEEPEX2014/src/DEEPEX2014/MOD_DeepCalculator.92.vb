@@ -18,7 +18,7 @@ Partial Module MOD_DeepCalculator
             Dim gw As Double = DS.Water(0).g
             ' The 0.001 scaling is applied only for English units. The overload that takes gw uses
             ' it as passed.
-            If DS.ProjectInfo.UnitSystem = MOD_ProjectInfo.ProjectInfoClass.UnitSystems.English Then gw *= 0.001
+            If DS.ProjectInfo.UnitSystem = eUnitSystem.English Then gw *= 0.001
 
             Dim groundPointsSorted As List(Of PointF) = DS.GetGroundSurfacePoints(MyN, False)
 
@@ -32,7 +32,7 @@ Partial Module MOD_DeepCalculator
 
             Dim deltaX As Double = 5   'ft
             ' The comparison uses >, so every unit system after English in the enum uses 2.
-            If DS.ProjectInfo.UnitSystem > MOD_ProjectInfo.ProjectInfoClass.UnitSystems.English Then deltaX = 2   'm
+            If DS.ProjectInfo.UnitSystem > eUnitSystem.English Then deltaX = 2   'm
 
 
             Dim useCustomSurface As Boolean = False
@@ -147,7 +147,7 @@ Partial Module MOD_DeepCalculator
             Next
 
             Dim deltaX As Double = 5   'ft
-            If DS.ProjectInfo.UnitSystem > MOD_ProjectInfo.ProjectInfoClass.UnitSystems.English Then deltaX = 2   'm
+            If DS.ProjectInfo.UnitSystem > eUnitSystem.English Then deltaX = 2   'm
 
 
             Dim useCustomSurface As Boolean = False

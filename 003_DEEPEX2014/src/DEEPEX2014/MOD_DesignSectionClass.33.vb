@@ -616,7 +616,7 @@ Partial Module MOD_DesignSectionClass
 
                 zoneCORE.UseCustomFEmesh = True
                 zoneCORE.MeshDensity = 1.8
-                If p3.GeneralInfo.UnitSystem = UnitOfMeasureFromPiezometricMeasures.FEET Then zoneCORE.MeshDensity = 6
+                If p3.GeneralInfo.UnitSystem = eUnitSystem.FEET Then zoneCORE.MeshDensity = 6
                 zones.Add(zoneCORE)
 
             Else

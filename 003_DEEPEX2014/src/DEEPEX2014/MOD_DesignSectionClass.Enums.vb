@@ -37,4 +37,36 @@ Partial Module MOD_DesignSectionClass
         enumShape
     End Enum
 End Module
+Partial Module MOD_DesignSectionClass
+    Public Enum supportTypeName
+        RigidSupport
+        ElasticSupport
+        Strutshore
+    End Enum
+    Public Enum eType
+        Slab
+        K_Element
+        HingedRodElement
+        PileCapMicroPile
+        CantileverTaper
+    End Enum
+    Public Enum RT_WALL_TYPE
+        GRAVITY
+        PIER_TYPE_GRAVITY
+        PILE_SUPPORTED_ABUTMENT
+        QUAY_WITH_OPEN_CELLS
+        SEGMENTAL_BLOCK_WALL
+    End Enum
+    Public Enum SubGradeElevationTypes
+        Uniform
+        UniformSubGradetoWallBase
+    End Enum
+    Public Enum DeepEx_AnalysisType
+        Geometry
+        Slope_Check
+    End Enum
+    Public Enum SoilParameterType
+        c
+    End Enum
+End Module
 End Namespace

@@ -974,7 +974,7 @@ Partial Module MOD_DesignSections
                 S(rowIndex, i) = "N/A"
 
                 If DS.UseFE Then
-                    If DS.Stages(i).AnalysisType = PLAXIS.AnalysisTypeEnum.FiniteElement Then
+                    If DS.Stages(i).AnalysisType = AnalysisTypeEnum.FiniteElement Then
                         If DS.Stages(i).FEM_IsCalculated Then
                             S(rowIndex, i) = CStr(Round(DS.Stages(i).FS_FEM_C_PHI, 3))
                         End If

@@ -74,7 +74,7 @@ Partial Module MOD_DesignSections
         '07.29.2015
         'SET UNITS
         Select Case DS.MyInfo.UnitSystem
-            Case UnitsTypes.English
+            Case eUnitSystem.English
                 ' Grid spacing depends on the unit system: 10 ft major and 2.5 ft minor, or 3 m
                 ' major and 1 m minor. Any other unit system keeps the grid it had before.
                 DS.GlobalXY.MajorGridX = 10 : DS.GlobalXY.MinorGridX = 2.5
@@ -82,7 +82,7 @@ Partial Module MOD_DesignSections
                 DS.GlobalXY.Xtitle = "X (ft)"
                 DS.GlobalXY.Ytitle = "Z (ft)"
 
-            Case UnitsTypes.SI
+            Case eUnitSystem.SI
                 DS.GlobalXY.MajorGridX = 3 : DS.GlobalXY.MinorGridX = 1
                 DS.GlobalXY.MajorGridY = 3 : DS.GlobalXY.MinorGridY = 1
                 DS.GlobalXY.Xtitle = "X (m)"

@@ -460,13 +460,13 @@ ender:
         Dim convL As Double = MyI.ConvLD
         ' Thickness is the beam depth divided by convL, rounded to 2 decimals.
         MyW.W = Math.Round(MyW.Beam.D / convL, 2) 'thickness
-        If MyW.Beam.Type <> SectionProperty.WFsectionType.Rectangular Then
+        If MyW.Beam.Type <> WFsectionType.Rectangular Then
             ' The spacing may not be less than the flange width. In that case it becomes 1.2 times
             ' the width; for example, bf / convL = 0.30 gives S = 0.36.
             If MyW.S < MyW.Beam.bf / convL Then
                 MyW.S = Math.Round(MyW.Beam.bf / convL * 1.2, 2)
             End If
-            If MyW.Beam.Type = SectionProperty.WFsectionType.DoubleChannel And MyW.UseDoubleChannel Then
+            If MyW.Beam.Type = WFsectionType.DoubleChannel And MyW.UseDoubleChannel Then
                 ' A double channel is two flanges plus the offset between them.
                 MyW.Sact = Math.Round((2 * MyW.Beam.bf + MyW.ChannelOffset) / convL, 2) 'actual
             Else
@@ -491,8 +491,8 @@ ender:
     ''' </summary>
     Public Function SoldierPileSact(ByRef MyW As Wall, ByRef MyI As ProjectInformation) As Double
         Dim convL As Double = MyI.ConvLD
-        If MyW.Beam.Type <> SectionProperty.WFsectionType.Rectangular Then
-            If MyW.Beam.Type = SectionProperty.WFsectionType.DoubleChannel And MyW.UseDoubleChannel Then
+        If MyW.Beam.Type <> WFsectionType.Rectangular Then
+            If MyW.Beam.Type = WFsectionType.DoubleChannel And MyW.UseDoubleChannel Then
                 SoldierPileSact = Math.Round((2 * MyW.Beam.bf + MyW.ChannelOffset) / convL, 2) 'actual
             Else
                 SoldierPileSact = Math.Round(MyW.Beam.bf / convL, 2)
@@ -716,7 +716,7 @@ ender:
         If DS.Supports.Count = 0 Then Exit Function
         For SupInd = 0 To DS.Supports.Count - 1
             If DS.Supports(SupInd).IsActive(MyN) = False Then Continue For
-            If DS.Supports(SupInd).Type <> SupportDialogBox.SupportType.Flooring Then Continue For
+            If DS.Supports(SupInd).Type <> MOD_Supports.SupportType.Flooring Then Continue For
             If DS.Supports(SupInd).TreatSlabAsPlug(MyN) = False Then Continue For
             ' Z is the slab's middle, so half the thickness is subtracted to get its top. Points
             ' with Z above that are skipped.

@@ -87,10 +87,10 @@ Partial Module MOD_DesignSections
         For i = 0 To ii
             ' Walls other than RTW take their indices from the current wall section; only RTW
             ' walls are remapped against MCindex and MRindex.
-            If DS.Staging(i).MyWall.WallType <> clsWallType.enmRetainingType.RTW Then
+            If DS.Staging(i).MyWall.WallType <> enmRetainingType.RTW Then
                 DS.Staging(i).RT_Wal.ConcMatIndex = DS.GetWallSection(i, P3).ConcMatIndex
                 DS.Staging(i).RT_Wal.ConcSteelIndex = DS.GetWallSection(i, P3).ConcSteelIndex
-            ElseIf DS.Staging(i).MyWall.WallType = clsWallType.enmRetainingType.RTW Then
+            ElseIf DS.Staging(i).MyWall.WallType = enmRetainingType.RTW Then
                 PassMaterialChanges_ToRTwall(MCindex, MRindex, DS.Staging(i).RT_Wal, Mconc, Mrebar)
             End If
         Next i
@@ -243,7 +243,7 @@ NextI:
                 PassWallMat(W(x), MSTL, MCON, MREB, UserMat)
                 'Legacy
                 'set vertical and Horizontal rebar size to be equal
-                If W(x).WallType = clsWallType.enmRetainingType.CP Or W(x).WallType = clsWallType.enmRetainingType.DW Or W(x).WallType = clsWallType.enmRetainingType.SOE Then
+                If W(x).WallType = enmRetainingType.CP Or W(x).WallType = enmRetainingType.DW Or W(x).WallType = enmRetainingType.SOE Then
                     If W(x).UseReinforcement Then
                         For y = 0 To W(x).Diaphragm.GetUpperBound(0)
                             ' Horizontal spacing is set equal to vertical for reinforced CP, DW

@@ -732,7 +732,7 @@ SkipRv:
 
         'Set segment properties
         WALPER.SEGS(0).Name = "WN1"
-        WALPER.SEGS(0).ToeType = WSeg2D.ToeEndType.FIXED
+        WALPER.SEGS(0).ToeType = ToeEndType.FIXED
         WALPER.SEGS(0).StartPT.N1 = 0
         WALPER.SEGS(0).EndPT.N1 = 1
         WALPER.SEGS(0).L1 = 1.0#
@@ -740,21 +740,21 @@ SkipRv:
 
 
         WALPER.SEGS(1).Name = "WN1"
-        WALPER.SEGS(1).ToeType = WSeg2D.ToeEndType.FIXED
+        WALPER.SEGS(1).ToeType = ToeEndType.FIXED
         WALPER.SEGS(1).StartPT.N1 = 1
         WALPER.SEGS(1).EndPT.N1 = 2
         WALPER.SEGS(1).L1 = 1.0#
         WALPER.SEGS(1).L2 = 1.0#
 
         WALPER.SEGS(2).Name = "WN2"
-        WALPER.SEGS(2).ToeType = WSeg2D.ToeEndType.FIXED
+        WALPER.SEGS(2).ToeType = ToeEndType.FIXED
         WALPER.SEGS(2).StartPT.N1 = 2
         WALPER.SEGS(2).EndPT.N1 = 3
         WALPER.SEGS(2).L1 = 1.0#
         WALPER.SEGS(2).L2 = 1.0#
 
         WALPER.SEGS(3).Name = "WN4"
-        WALPER.SEGS(3).ToeType = WSeg2D.ToeEndType.FIXED
+        WALPER.SEGS(3).ToeType = ToeEndType.FIXED
         WALPER.SEGS(3).StartPT.N1 = 3
         WALPER.SEGS(3).EndPT.N1 = 0
         WALPER.SEGS(3).L1 = 1.0#

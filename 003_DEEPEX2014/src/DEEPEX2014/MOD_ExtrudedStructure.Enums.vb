@@ -7,4 +7,19 @@ Partial Module MOD_ExtrudedStructure
         End Enum
     End Class
 End Module
+Partial Module MOD_ExtrudedStructure
+    Public Enum eUnits
+        m_kN
+        eSiUnits
+        English
+        Metric
+    End Enum
+    Public Enum eLoadUnitSystem
+        U_kN_m2_Pa
+        U_kips_ft2
+    End Enum
+    Public Enum _3DOBj
+        MeshUndump
+    End Enum
+End Module
 End Namespace

@@ -8,4 +8,13 @@ Partial Module MOD_Footings
         UseUserDefinedDistance
     End Enum
 End Module
+Partial Module MOD_Footings
+    Public Enum UNIT_SYSTEM_TYPE
+        MKS
+        IMPERIAL
+    End Enum
+    Public Enum UNIT_CODE_TYPE
+        m
+    End Enum
+End Module
 End Namespace

@@ -8,4 +8,30 @@ Partial Module MOD_InclinoViewer
         End Enum
     End Class
 End Module
+Partial Module MOD_InclinoViewer
+    Public Enum sensor_type_general
+        SF_TILTMETER_1D
+        SF_CRACKMETER_1D
+    End Enum
+    Public Enum Tg_Type
+        Cumulative_Deviation_A
+        Cumulative_Deviation_B
+        Rotation_A
+        Rotation_B
+    End Enum
+    Public Enum Defined_Units
+        Units_mm_m
+        Units_Feet_in
+    End Enum
+    Public Enum UnitsLength
+        Thousands
+        Millimiters
+    End Enum
+    Public Enum ReportDateType
+        SystemDef
+    End Enum
+    Public Enum GraphType
+        Horzintal_Displacement
+    End Enum
+End Module
 End Namespace

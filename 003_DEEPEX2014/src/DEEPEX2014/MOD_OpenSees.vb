@@ -171,7 +171,7 @@ Partial Module MOD_OpenSees
             Dim TBout As String
             If SP.Count <> 0 Then
                 For i As Integer = 0 To SP.Count - 1
-                    If SP(i).Type = UC_Support.SupportCode.Tieback Then
+                    If SP(i).Type = SupportCode.Tieback Then
                         TBout = ""
                         TBout = ExportTieback(SP(i))
                         If TBout <> "" Then

@@ -59,24 +59,24 @@ Partial Module MOD_PARATIE
                 Case 0
                     Select Case DS.ProblemType
                         Case enumProblemType.EXCAV
-                            DR_SideParatie = enumSide.LEFT
+                            DR_SideParatie = driveside.LEFT
                         Case enumProblemType.EMBANK
-                            DR_SideParatie = enumSide.RIGHT
+                            DR_SideParatie = driveside.RIGHT
                         Case enumProblemType.SLOPESTABIL
-                            DR_SideParatie = enumSide.RIGHT
+                            DR_SideParatie = driveside.RIGHT
                         Case enumProblemType.FILLEXCAV
-                            DR_SideParatie = enumSide.LEFT
+                            DR_SideParatie = driveside.LEFT
                     End Select
                 Case 1
                     Select Case DS.ProblemType
                         Case enumProblemType.EXCAV
-                            DR_SideParatie = enumSide.RIGHT
+                            DR_SideParatie = driveside.RIGHT
                         Case enumProblemType.EMBANK
-                            DR_SideParatie = enumSide.LEFT
+                            DR_SideParatie = driveside.LEFT
                         Case enumProblemType.SLOPESTABIL
-                            DR_SideParatie = enumSide.RIGHT
+                            DR_SideParatie = driveside.RIGHT
                         Case enumProblemType.FILLEXCAV
-                            DR_SideParatie = enumSide.LEFT
+                            DR_SideParatie = driveside.LEFT
                     End Select
             End Select
         End If
@@ -253,10 +253,10 @@ Partial Module MOD_PARATIE
         ' and the right one faces 180 degrees.
         If DrLeft = True Then
             YR = 1
-            DR_SideParatie = enumSide.LEFT
+            DR_SideParatie = driveside.LEFT
         Else
             YR = 2
-            DR_SideParatie = enumSide.RIGHT
+            DR_SideParatie = driveside.RIGHT
         End If
         PAR_ADD_SOILgeneral = "soil " & snL & " " & Wname & " " & MyBottom & " " & MyTop & " " & YR & " 0" & vbCrLf
         If DrLeft = True Then
@@ -385,10 +385,10 @@ Partial Module MOD_PARATIE
         PAR_ADD_SOILgeneral = "soil " & snL & " " & Wname & " " & MyBottom & " " & MyTop & " " & YR & " 0" & vbCrLf
         If DrLeft = True Then
             YR = 2
-            DR_SideParatie = enumSide.LEFT
+            DR_SideParatie = driveside.LEFT
         Else
             YR = 1
-            DR_SideParatie = enumSide.RIGHT
+            DR_SideParatie = driveside.RIGHT
         End If
         PAR_ADD_SOILgeneral = PAR_ADD_SOILgeneral & "soil " & snR & " " & Wname & " " & MyBottom & " " & MyTop & " " & YR & " 180" & vbCrLf
     End Function

@@ -8,4 +8,12 @@ Partial Module MOD_PILE_DEEPFND
         GeoUplift
     End Enum
 End Module
+Partial Module MOD_PILE_DEEPFND
+    Public Enum POSS
+        PilE
+        ShaT_Steel
+        PileElemenTFloorSlaB
+        WallElemenT
+    End Enum
+End Module
 End Namespace

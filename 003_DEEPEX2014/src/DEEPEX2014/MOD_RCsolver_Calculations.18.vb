@@ -222,7 +222,7 @@ Partial Module MOD_RCsolver_Calculations
             ' D is scaled to millimetres. SI systems multiply by 10 and the others by 25.4, so D
             ' must arrive in centimetres or inches respectively.
             Dim D_mm = D
-            If MyI.UnitSystem >= enuUnitSystem.SI_kN_m Then
+            If MyI.UnitSystem >= eUnitSystem.SI_kN_m Then
                 D_mm *= 10
             Else
                 D_mm *= 25.4
@@ -255,9 +255,9 @@ Partial Module MOD_RCsolver_Calculations
             ' conversion.
             Vrdc *= 1000
 
-            If MyI.UnitSystem <> enuUnitSystem.SI_kN_m Then
+            If MyI.UnitSystem <> eUnitSystem.SI_kN_m Then
                 Dim MyUnit As New UnitConversion
-                MyUnit = DetermineUnitConvertor(enuUnitSystem.SI_kN_m, MyI.UnitSystem)
+                MyUnit = DetermineUnitConvertor(eUnitSystem.SI_kN_m, MyI.UnitSystem)
                 Vrdc *= MyUnit.S
             End If
             Vrdc *= MyI.ConvDX ^ 2
@@ -680,7 +680,7 @@ Partial Module MOD_RCsolver_Calculations
             bv_conv = bv
 
             ' convert to kN-m units
-            If MyI.UnitSystem <> enuUnitSystem.SI_kN_m Then
+            If MyI.UnitSystem <> eUnitSystem.SI_kN_m Then
                 MyU = DetermineUnitConvertor(UnitConvert(MyI.UnitSystem - 1), UnitConvert(1))
                 Ni *= MyU.F
                 bv_conv *= MyU.A

@@ -39,7 +39,7 @@ Partial Module MOD_RCsolver_Calculations
             ' until the same factors are divided out at the end, and apItemMetric is only set and
             ' used under this test.
             If MyU >= 2 Then
-                apItemMetric = DetermineUnitConvertor(UnitConvert(MyU - 1), UnitConvert(eUnitType.English))
+                apItemMetric = DetermineUnitConvertor(UnitConvert(MyU - 1), UnitConvert(eUnitSystem.English))
 
                 TEMPsection.ModifyUnits(apItemMetric, False)
                 Vu = Vu * apItemMetric.F

@@ -6,4 +6,60 @@ Partial Module MOD_RCsolver_Calculations
         EC_2
     End Enum
 End Module
+Partial Module MOD_RCsolver_Calculations
+    Public Enum CE_Section_Type
+        Circular
+        Rectangular
+    End Enum
+    Public Enum ConcreteStructureDuctilityClass
+        DCH
+        DCM
+    End Enum
+    Public Enum ConcreteElementType
+        Beam
+        Column
+    End Enum
+    Public Enum ConcreteCodeGeneralType
+        ACI
+        BS
+        EC2
+        AS
+        AS3600_2018
+        ACI318_2011
+    End Enum
+    Public Enum ConcreteSect
+        RECTANGULAR
+        TRAPEZIO
+        TxChord
+        CIRCULAR
+    End Enum
+    Public Enum enumSectionTypes
+        Circular_line
+    End Enum
+    Public Enum eACIcodes
+        AREMA_2015
+        AREMA_2021
+    End Enum
+    Public Enum eACIType
+        AS3600_Curves
+        eACIType2019_Tables
+    End Enum
+    Public Enum E_SlabSectionTypes
+        Circular
+        ConcreteGirder
+        TeeBeam
+    End Enum
+    Public Enum eUnitGeneral
+        English_US
+    End Enum
+    Public Enum PrestressingType
+        NON_PRESTRESSED
+    End Enum
+End Module
+Partial Module MOD_RCsolver_Calculations
+    Public Enum SejkDirection
+        X
+        Y
+    End Enum
+End Module
 End Namespace

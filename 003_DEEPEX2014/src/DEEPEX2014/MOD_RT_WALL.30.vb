@@ -154,7 +154,7 @@ Partial Module MOD_RT_WALL
                 ' The first pile gets a default length of 30, or 10 when the project is not in SI
                 ' units. The same value is used for its fixity length.
                 Dim L0 As Double = 30
-                If P3.GeneralInfo.UnitSystem > UnitSystemEN.SI Then L0 = 10
+                If P3.GeneralInfo.UnitSystem > eUnitSystem.SI Then L0 = 10
                 Dim Etip As New Lsection(L0, 0)
                 Etip.dL = L0
                 np.MyPile.MyPile.Li.Add(Etip)

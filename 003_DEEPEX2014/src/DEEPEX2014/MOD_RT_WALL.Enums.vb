@@ -27,4 +27,50 @@ Partial Module MOD_RT_WALL
         End Enum
     End Class
 End Module
+Partial Module MOD_RT_WALL
+    Public Enum ResistPressureMethod
+        Partial_Mobilization
+        Kp_Fraction_Guide_Walls
+        Rankine
+        At_Rest
+    End Enum
+    Public Enum Support_Type
+        STRUTTO_REACTION
+        CONNECTION_FIX
+        CONNECTION_ROT
+        CONNECTION_SLIDE
+        TIEBACK_ELASTIC
+        TIEBACK_ANCHOR
+        JET_GROUTING
+        FOUNDATION_PILE
+        DIAPHRAGM_WALL
+        STRUT
+        BELL_OUT_OF_BASE
+        HELICAL_PILE
+    End Enum
+    Public Enum RT_Type
+        Segmental
+    End Enum
+    Public Enum RT_General_WallType
+        CantilieverWall
+        PileWall
+    End Enum
+    Public Enum EPPWType
+        DriveAnchor
+    End Enum
+    Public Enum SectionTypeAll
+        ConcretePile
+    End Enum
+    Public Enum Legend
+        Bottom
+    End Enum
+    Public Enum AnchoredWallType
+        SingleTierPileBeam
+    End Enum
+End Module
+Partial Module MOD_RT_WALL
+    Public Enum ElementTyp
+        Spring
+    End Enum
+End Module
 End Namespace

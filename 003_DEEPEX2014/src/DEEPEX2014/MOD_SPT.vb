@@ -737,7 +737,7 @@ Public Module MOD_SPT
                 MyY(I) = Ymax - DP(I).Z
                 MyX(I) = DP(I).SPT
             Next
-            Draw_NewSingleArrayGraph(g, MyX, MyY, 1.0, GS, DrawResultsSettings(Mod_Graph_3Dplan.Graph_3D_variables.SPT), GS.ScaleX, MyL, Xo, Yo, False, _
+            Draw_NewSingleArrayGraph(g, MyX, MyY, 1.0, GS, DrawResultsSettings(Graph_3D_variables.SPT), GS.ScaleX, MyL, Xo, Yo, False, _
                                      "", 0, Brushes.LightBlue, False, GS, 2, MyFont)
 
 
@@ -805,7 +805,7 @@ L0:
                 MyY(I) = Ymax - DP(I).Z
                 MyX(I) = DP(I).SPT
             Next
-            Draw_NewSingleArrayGraph(g, MyX, MyY, 1.0, GS, DrawResultsSettings(Mod_Graph_3Dplan.Graph_3D_variables.SPT), GS.ScaleX, MyL, Xo, Yo, False, _
+            Draw_NewSingleArrayGraph(g, MyX, MyY, 1.0, GS, DrawResultsSettings(Graph_3D_variables.SPT), GS.ScaleX, MyL, Xo, Yo, False, _
                                      "", 0, Brushes.LightBlue, False, GS, 2, MyFont)
 
 
@@ -870,7 +870,7 @@ L0:
                 MyY(I) = Ymax - DP(I).Z
                 MyX(I) = DP(I).SPT
             Next
-            Draw_NewSingleArrayGraph(g, MyX, MyY, 1.0, GS, DrawResultsSettings(Mod_Graph_3Dplan.Graph_3D_variables.SPT), GS.ScaleX, MyL, Xo, Yo, False, _
+            Draw_NewSingleArrayGraph(g, MyX, MyY, 1.0, GS, DrawResultsSettings(Graph_3D_variables.SPT), GS.ScaleX, MyL, Xo, Yo, False, _
                                      "", 0, Brushes.LightBlue, False, GS, 2, MyFont)
 
 
@@ -941,7 +941,7 @@ L0:
                     MyX(iCounter) = DP(I).RQD
                 End If
             Next
-            Draw_NewSingleArrayGraph(g, MyX, MyY, 1.0, GS, DrawResultsSettings(Mod_Graph_3Dplan.Graph_3D_variables.RQD), GS.ScaleX, MyL, Xo, Yo, False, _
+            Draw_NewSingleArrayGraph(g, MyX, MyY, 1.0, GS, DrawResultsSettings(Graph_3D_variables.RQD), GS.ScaleX, MyL, Xo, Yo, False, _
                                      "", 0, Brushes.LightBlue, False, GS, 2, MyFont)
 
 

@@ -23,4 +23,30 @@ Partial Module MOD_SegmentalLining
         Chamfer
     End Enum
 End Module
+Partial Module MOD_SegmentalLining
+    Public Enum SEGMENTAL_RING_CATEGORY
+        MainSegment
+        CounterSegSize
+        CounterSegSizeMirror
+        KeySegment
+    End Enum
+    Public Enum SEGMENT_SHAPE
+        Rectangular
+        Trapezoidal_Bottom
+    End Enum
+    Public Enum JOINT_ADDYTIVITY_TYPE
+        [None]
+        Addditive
+        Both_Ways_Varying
+    End Enum
+    Public Enum RADIAL_DEF
+        Center_To_Segment
+    End Enum
+    Public Enum TAPER_DEFINTION
+        Angle_Defined
+    End Enum
+    Public Enum SEGMENT_SIZE_TYPE
+        DR0
+    End Enum
+End Module
 End Namespace

@@ -8,4 +8,10 @@ Partial Module MOD_Slabs3D
         End Enum
     End Class
 End Module
+Partial Module MOD_Slabs3D
+    Public Enum SlabType
+        Perimeter
+        Surface
+    End Enum
+End Module
 End Namespace

@@ -7,4 +7,38 @@ Partial Module MOD_SlopeStabl
         End Enum
     End Structure
 End Module
+Partial Module MOD_SlopeStabl
+    Public Enum nSTRANDresults
+        Now
+        Max
+        Global
+    End Enum
+    Public Enum eLoadFactorCode
+        Ignore_load
+        Unfavorable
+        Favorable
+        Auto
+    End Enum
+    Public Enum nSTRESSresults
+        GEO
+        STR
+        Strand
+    End Enum
+    Public Enum eVerticalSlicesType
+        DeepVerticalSlices
+        ActiveVerticalSlices
+        CoulombVerticalSlices_Passive
+    End Enum
+    Public Enum SupportModuleType
+        Wall_StripReinfLEM_Elev
+        Wall_SoilNail_Elev
+        WallLoadReinforcement
+    End Enum
+    Public Enum eTypeOfBearingSupport
+        LimitEquilibriumWinkler
+    End Enum
+    Public Enum Mod_Precision
+        SetPrecisionMode
+    End Enum
+End Module
 End Namespace

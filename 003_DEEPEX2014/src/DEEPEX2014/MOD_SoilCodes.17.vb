@@ -25,7 +25,7 @@ Partial Module MOD_SoilCodes
             .ResetCases(8)
 
             S1.HasGeneralCodeMode = True
-            S1.GeneralCodeMode = DeepExStructures.GeneralDesignMode_enum.LRFD_2020
+            S1.GeneralCodeMode = GeneralDesignMode_enum.LRFD_2020
 
 
             .Name = "ASCE/SEI 7-22"    'Following AASHTO bearing codes

@@ -38,4 +38,59 @@ Partial Module MOD_SoilCodes
         None
     End Enum
 End Module
+Partial Module MOD_SoilCodes
+    Public Enum EC7Rfactors
+        [None]
+        R1R2
+        R2R3
+    End Enum
+    Public Enum esCombination
+        ExtremeValue
+        Added
+    End Enum
+    Public Enum RcombinationPiles
+        Santoyo
+    End Enum
+    Public Enum RcombinationHelical
+        BrownQUICK
+    End Enum
+    Public Enum Pilecasestr
+        DrivenRotDrilledCFA
+    End Enum
+    Public Enum HelCaseConst
+        UseDavisson
+    End Enum
+    Public Enum SoilCodeGeneralMode
+        USA_AASHTO_LRFD_8th_ed_2017
+    End Enum
+    Public Enum ReinforcementMode
+        LRFD
+    End Enum
+    Public Enum PileCodeEC7
+        AASHTO_LRFD_8th_edition_USA
+    End Enum
+    Public Enum PileCapacityMode
+        LRFD
+    End Enum
+    Public Enum EngUnitenum
+        UnitF
+    End Enum
+    Public Enum EN_Code_Type
+        BS_6349_1
+    End Enum
+    Public Enum AASHTO_GENERAL_CODE_MODES
+        Caltrans_LRFD_8th_2019_ABUTMENTS
+    End Enum
+End Module
+Partial Module MOD_SoilCodes
+    Public Enum enumGeneralCodeMode
+        GEN_CALTRANS_2012_MULTIPLIER
+    End Enum
+    Public Enum GeneralDesignMode_enum
+        LRFD_2020
+    End Enum
+    Public Enum PileResultCombination
+        General
+    End Enum
+End Module
 End Namespace

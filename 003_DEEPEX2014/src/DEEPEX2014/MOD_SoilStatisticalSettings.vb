@@ -5,6 +5,21 @@ Imports System.Xml
 
 Namespace DEEPEX2014
 Module MOD_SoilStatisticalSettings
+    ''' <summary>
+    ''' General soil parameter types, in the order of their equation number ranges (friction angle
+    ''' 0-999, su 1000-1999, density 2000-2999, ...); the report asks for 2, 0, 1 and 4.
+    ''' </summary>
+    Public Enum Mod_GeneralType
+        FrictionAngle = 0
+        su = 1
+        Density = 2
+        Bond = 3
+        ModulusE = 4
+        RelativeDensity = 5
+        Strain50 = 6
+        kReese = 7
+        OCR = 8
+    End Enum
     Public SoilEstimationSets As New List(Of SoilEstimationSet)
 
     ''' <summary>

@@ -24,13 +24,13 @@ Partial Module MOD_StageClass
             Drive_Ka_Mult = 1.3
             Drive_Ka_Htri = 25
             Drive_AdaptiveApparent_UsePeckForSu = True
-            If DS.ProjectInfo.UnitSystem = EnumUnits.English Then
+            If DS.ProjectInfo.UnitSystem = eUnitSystem.English Then
                 Drive_TwoStep_RM1 = 2.4 / 100
                 Drive_TwoStep_RM2 = 1.2 / 100
             Else
                 ' Other unit systems start from values scaled by the ratio of the English S factor
                 ' to this system's S factor. The enum value is offset by one to index UnitConvert.
-                Dim Us As Double = UnitConvert(EnumUnits.English).S / UnitConvert(DS.ProjectInfo.UnitSystem - 1).S
+                Dim Us As Double = UnitConvert(eUnitSystem.English).S / UnitConvert(DS.ProjectInfo.UnitSystem - 1).S
                 ' Results are rounded to two decimals after scaling. With Us = 1, RM1 = 3.77 and
                 ' RM2 = 1.89. RM2's constant is half of RM1's, the same ratio as 1.2 to 2.4 in the
                 ' English branch.
@@ -73,7 +73,7 @@ Partial Module MOD_StageClass
             ' 0.5 applies to every unit system except English, which the next check overrides to
             ' 2. The override must stay after this line.
             Resist_IgnorePasssiveDepth = 0.5
-            If DS.ProjectInfo.UnitSystem = EnumUnits.English Then
+            If DS.ProjectInfo.UnitSystem = eUnitSystem.English Then
                 Resist_IgnorePasssiveDepth = 2
             End If
 

@@ -26,7 +26,7 @@ Partial Module MOD_SteelBeamCalculator
             Dim Fyf As Double = MyS.Fy
             ' The Table 2 constants expect Fy in MPa. Example: Fy = 350 MPa gives sqrt = 18.71, so
             ' the flange limits are 7.75, 9.09 and 10.69.
-            If MyI.UnitSystem <> UnitSystemCode.SI Then Fyf *= UnitConvert(UnitSystemCode.SI - 1).fc / UnitConvert(MyI.UnitSystem - 1).fc 'bring little fy in Mpa units
+            If MyI.UnitSystem <> eUnitSystem.SI Then Fyf *= UnitConvert(eUnitSystem.SI - 1).fc / UnitConvert(MyI.UnitSystem - 1).fc 'bring little fy in Mpa units
             '1) Classifying sections based on table 2
             '2) based on computed table 2 values and 3) on non/compact maximums.  WebIsCompact parameter stores function values
             If MyS.Type = SectionTypeCodes.W_Section Or MyS.Type = SectionTypeCodes.C_Section Or MyS.IsCustom Then 'classify section flange not part for plates: Table 2

@@ -50,6 +50,7 @@ Partial Module MOD_SteelBeams
         Public Enum enumSteelSectionType
             WIDE_FLANGE
             HSS
+            STEELBEAM_CHANNEL
         End Enum
         Public Enum BeamType
             Hpile

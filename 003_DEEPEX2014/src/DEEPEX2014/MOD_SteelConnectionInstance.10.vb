@@ -288,7 +288,7 @@ Partial Module MOD_SteelConnectionInstance
 
             Dim s3 As MOD_Struts3D.Strut3DD = MOD_Struts3D.Strut3DD.ReturnFromTag(P3.Struts3D, PROTOTYPE.STRUT_TAG)
             If s3 Is Nothing Then Exit Sub
-            If s3.StrutSectionType <> Mod_2D_TYPES.enumGeneralStrutTypes.Structural Then Exit Sub
+            If s3.StrutSectionType <> enumGeneralStrutTypes.Structural Then Exit Sub
 
             Dim m3 As Integer = s3.SP_Index
 
@@ -300,7 +300,7 @@ Partial Module MOD_SteelConnectionInstance
                 Dim s4 As MOD_Struts3D.Strut3DD = MOD_Struts3D.Strut3DD.ReturnFromTag(P3.Struts3D, v.STRUT_TAG)
 
                 If s4 Is Nothing Then GoTo NEXT_V
-                If s4.StrutSectionType <> Mod_2D_TYPES.enumGeneralStrutTypes.Structural Then GoTo NEXT_V
+                If s4.StrutSectionType <> enumGeneralStrutTypes.Structural Then GoTo NEXT_V
 
                 Dim m4 As Integer = s4.SP_Index
 
@@ -349,7 +349,7 @@ NEXT_V:
             ' among wale segments.
             Dim W3 As MOD_Wales3D.WaleSegment = MOD_Wales3D.WaleSegment.ReturnFromTag(P3.WaleSegments, PROTOTYPE.STRUT_TAG)
             If W3 Is Nothing Then Exit Sub
-            If W3.WalerSectionType <> Mod_2D_TYPES.enumGeneralWalerTypes.Structural Then Exit Sub
+            If W3.WalerSectionType <> enumGeneralWalerTypes.Structural Then Exit Sub
 
             Dim m3 As Integer = W3.WL_Index
 
@@ -360,7 +360,7 @@ NEXT_V:
                 If v.STRUT_TAG_TYPE <> 1 Then GoTo NEXT_V 'to be only applicable to wales at the moment
                 Dim W4 As MOD_Wales3D.WaleSegment = MOD_Wales3D.WaleSegment.ReturnFromTag(P3.WaleSegments, v.STRUT_TAG)
                 If W4 Is Nothing Then GoTo NEXT_V
-                If W4.WalerSectionType <> Mod_2D_TYPES.enumGeneralWalerTypes.Structural Then GoTo NEXT_V
+                If W4.WalerSectionType <> enumGeneralWalerTypes.Structural Then GoTo NEXT_V
 
                 Dim m4 As Integer = W4.WL_Index
 

@@ -30,4 +30,11 @@ Partial Module MOD_SupportElement
         Struts
     End Enum
 End Module
+Partial Module MOD_SupportElement
+    Public Enum CONNECTION_ELEMENT_3D
+        Strut3D
+        Slab3D
+        Wale3D
+    End Enum
+End Module
 End Namespace

@@ -113,7 +113,7 @@ Partial Module MOD_Supports
 
         Public Function ReturnSTRcolor(ByRef MyN As Integer, ByRef TB As Tieback, ByRef MyDrawResults() As Boolean, ByRef Frame3DIsCalculated As Boolean) As System.Drawing.Color
             ReturnSTRcolor = TB.StrandColor
-            If MyDrawResults(MOD_DrawConstantsEnumerations.DrawID.StressLine) = True And Frame3DIsCalculated = True Then
+            If MyDrawResults(DrawID.StressLine) = True And Frame3DIsCalculated = True Then
                 ' MyN is clamped to the last stage in IsActive, so later stages reuse the last
                 ' stage's colour.
                 ReturnSTRcolor = MOD_DrawDeepEX2D.DrawDeepEX2D.SupportStressColor(Me, Math.Min(MyN, Me.IsActive.GetUpperBound(0)), 1, 0)
@@ -122,7 +122,7 @@ Partial Module MOD_Supports
 
         Public Function ReturnGEOcolor(ByRef MyN As Integer, ByRef TB As Tieback, ByRef MyDrawResults() As Boolean, ByRef Frame3DIsCalculated As Boolean) As System.Drawing.Color
             ReturnGEOcolor = TB.FixColor
-            If MyDrawResults(MOD_DrawConstantsEnumerations.DrawID.StressLine) = True And Frame3DIsCalculated = True Then
+            If MyDrawResults(DrawID.StressLine) = True And Frame3DIsCalculated = True Then
                 ReturnGEOcolor = MOD_DrawDeepEX2D.DrawDeepEX2D.SupportStressColor(Me, Math.Min(MyN, Me.IsActive.GetUpperBound(0)), 2, 0)
             End If
         End Function

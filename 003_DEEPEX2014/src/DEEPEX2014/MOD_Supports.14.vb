@@ -62,12 +62,12 @@ Partial Public Class Support_New
             Try
                 MySP.MyXML(MyJ).Add_SimpleText("Examine ultimate structural capacity for steel strut at Elev. " & Math.Round(MySP.Z, 3) & DS.ProjectInfo.UnitL & " stage" & MyJ)
                 Select Case MySP.StrutSectionType
-                    Case MOD_Strut_XX.StrutType.StandardSteelPipe
+                    Case StrutType.StandardSteelPipe
                         Check_Steel_Strut(MyJ, B, MyL, MySP, P3.Struts(MySP.Index), MOD_SteelCodes.SteelCodes(DS.MySupportSteelCodeULT), False, False, MyErr, UnitSystem, i, DS.ProjectInfo, False, DS, MySP.MyXML(MyJ), MySP.IncludeSecondaryPY, FS_S)
-                    Case MOD_Strut_XX.StrutType.HydraulicStrut
+                    Case StrutType.HydraulicStrut
                         Check_Steel_Strut(MyJ, B, MyL, MySP, P3.HydraulicStruts(MySP.Index).MainStrutSection, MOD_SteelCodes.SteelCodes(DS.MySupportSteelCodeULT), False, False, MyErr, UnitSystem, i, DS.ProjectInfo, False, DS, MySP.MyXML(MyJ), MySP.IncludeSecondaryPY, FS_S)
                         P3.HydraulicStruts(MySP.Index).CheckAgainstRatedStrengths(B, False, MySP.Lfree, MOD_SteelCodes.SteelCodes(DS.MySupportSteelCodeULT).IsService, MyL)
-                    Case MOD_Strut_XX.StrutType.TimberStrut
+                    Case StrutType.TimberStrut
                         'Timber Design for timber pile elements.
                         Dim TimberPostSTR As New MOD_TimberDesign.TimberPileSTRdesign
                         TimberPostSTR.AnalyzePost(P3.TimberStrutSections(MySP.Index), MyL, B, DS.ProjectInfo, P3.Timber(P3.TimberStrutSections(MySP.Index).TimbMatIndex), MOD_TimberDesign.TimberCodes(DS.TimberCodeIndex), True, True, MySP.MyXML(MyJ))
@@ -90,9 +90,9 @@ Partial Public Class Support_New
                         MySP.MyXML(MyJ).Add_SimpleText("Allowable structural design code is different from code for defining ultimate strut capacity.")
                         MySP.MyXML(MyJ).Add_SimpleText("Examine service structural capacity for steel strut at Elev. " & Math.Round(MySP.Z, 3) & DS.ProjectInfo.UnitL & " stage" & MyJ)
                         Select Case MySP.StrutSectionType
-                            Case MOD_Strut_XX.StrutType.StandardSteelPipe
+                            Case StrutType.StandardSteelPipe
                                 Check_Steel_Strut(MyJ, B, MyL, MySP, P3.Struts(MySP.Index), MOD_SteelCodes.SteelCodes(DS.MySupportSteelCodeALL), False, False, MyErr, UnitSystem, i, DS.ProjectInfo, True, DS, MySP.MyXML(MyJ), MySP.IncludeSecondaryPY, 1.0#)
-                            Case MOD_Strut_XX.StrutType.HydraulicStrut
+                            Case StrutType.HydraulicStrut
                                 Check_Steel_Strut(MyJ, B, MyL, MySP, P3.HydraulicStruts(MySP.Index).MainStrutSection, MOD_SteelCodes.SteelCodes(DS.MySupportSteelCodeALL), True, True, MyErr, UnitSystem, i, DS.ProjectInfo, True, DS, MySP.MyXML(MyJ), MySP.IncludeSecondaryPY, 1.0#)
                                 P3.HydraulicStruts(MySP.Index).CheckAgainstRatedStrengths(B, True, MySP.Lfree, MOD_SteelCodes.SteelCodes(DS.MySupportSteelCodeALL).IsService, MyL)
                         End Select
@@ -115,7 +115,7 @@ Partial Public Class Support_New
                         ' A hydraulic strut with a rated strength may return a zero ratio. In that
                         ' case the ratio is rebuilt from the stage axial force Fx over the
                         ' allowable load.
-                        If B.StressCheck = 0.0# And MySP.StrutSectionType = MOD_Strut_XX.StrutType.HydraulicStrut Then
+                        If B.StressCheck = 0.0# And MySP.StrutSectionType = StrutType.HydraulicStrut Then
                             If P3.HydraulicStruts(MySP.Index).HasRatedStrength Then
                                 If B.Pa > 0 Then
                                     B.StressCheck = MySP.Fx(MyJ) / B.Pa
@@ -241,16 +241,16 @@ Partial Public Class Support_New
 
             Select Case MySP.StrutSectionType
 
-                Case MOD_Strut_XX.StrutType.StandardSteelPipe
+                Case StrutType.StandardSteelPipe
                     ' Thermal effects are passed to the section before the capacity check so they
                     ' enter the loads.
                     PassThermalToStrut(MyN, MySP, P3.Struts(MySP.Index), DS.ProjectInfo, MySP.MyXML(MyN), P3)
                     Check_Steel_Strut(MyN, B, MyL, MySP, P3.Struts(Jx), MOD_SteelCodes.SteelCodes(DS.MySupportSteelCodeULT), True, True, MyErr, UnitSystem, i, DS.ProjectInfo, False, DS, MySP.MyXML(MyN), False, FS_S)
-                Case MOD_Strut_XX.StrutType.HydraulicStrut
+                Case StrutType.HydraulicStrut
                     PassThermalToStrut(MyN, MySP, P3.HydraulicStruts(MySP.Index).MainStrutSection, DS.ProjectInfo, MySP.MyXML(MyN), P3)
                     Check_Steel_Strut(MyN, B, MyL, MySP, P3.HydraulicStruts(MySP.Index).MainStrutSection, MOD_SteelCodes.SteelCodes(DS.MySupportSteelCodeULT), True, True, MyErr, UnitSystem, i, DS.ProjectInfo, False, DS, MySP.MyXML(MyN), False, FS_S)
                     P3.HydraulicStruts(MySP.Index).CheckAgainstRatedStrengths(B, False, MySP.Lfree, MOD_SteelCodes.SteelCodes(DS.MySupportSteelCodeULT).IsService, MyL)
-                Case MOD_Strut_XX.StrutType.TimberStrut
+                Case StrutType.TimberStrut
                     'Timber Design for timber pile elements.
                     Dim TimberPostSTR As New MOD_TimberDesign.TimberPileSTRdesign
                     ' Loads are built into MyL before AnalyzePost, because the timber path gets no
@@ -270,7 +270,7 @@ Partial Public Class Support_New
             ' Same rule as for struts: differing codes trigger an allowable-code recheck and
             ' FS_ULT is set to 1. Type 2 is excluded.
             If DS.MySupportSteelCodeULT <> DS.MySupportSteelCodeALL And MySP.StrutSectionType <> 2 Then
-                If MySP.StrutSectionType = MOD_Strut_XX.StrutType.StandardSteelPipe Then
+                If MySP.StrutSectionType = StrutType.StandardSteelPipe Then
                     Check_Steel_Strut(MyN, B, MyL, MySP, P3.Struts(Jx), MOD_SteelCodes.SteelCodes(DS.MySupportSteelCodeALL), True, True, MyErr, UnitSystem, i, DS.ProjectInfo, True, DS, MySP.MyXML(MyN), False, 1.0#)
                 Else
                     Check_Steel_Strut(MyN, B, MyL, MySP, P3.HydraulicStruts(MySP.Index).MainStrutSection, MOD_SteelCodes.SteelCodes(DS.MySupportSteelCodeALL), True, True, MyErr, UnitSystem, i, DS.ProjectInfo, True, DS, MySP.MyXML(MyN), False, 1.0#)
@@ -284,7 +284,7 @@ Partial Public Class Support_New
                 B.MaY = B.MaY / FS_Limit
                 B.Pa = B.Pa / FS_Limit
                 B.StressCheck = B.StressCheck * FS_Limit
-                If B.StressCheck = 0.0# And MySP.StrutSectionType = MOD_Strut_XX.StrutType.HydraulicStrut Then
+                If B.StressCheck = 0.0# And MySP.StrutSectionType = StrutType.HydraulicStrut Then
                     If P3.HydraulicStruts(MySP.Index).HasRatedStrength Then
                         If B.Pa > 0 Then
                             B.StressCheck = MySP.Fx(MyN) / B.Pa

@@ -122,6 +122,41 @@ Partial Module MOD_Supports
         SoilNail
         UserFenderSystem
         CIPE
+        ELspring
+        RCpile
+        Ram
+        Spring
+        TieRod
+        WaleBeam
+        slurrypanel
+        soldier
+        HelicalAnchor
+        TiebackWall
+        Flooring
+    End Enum
+End Module
+Partial Module MOD_Supports
+    Public Enum TpSupport
+        e_SoilReinforcement_Strap
+        e_SoilReinforcement_Anchor
+        e_MSE_Wall
+        e_Slab
+    End Enum
+    Public Enum dxSectionType
+        RectSLAB
+        dxVoided_SLAB
+    End Enum
+    Public Enum eDepExObjects
+        Anchor
+        Helical_Pile
+    End Enum
+    Public Enum ANCHOR_POSITION
+        FREE
+    End Enum
+End Module
+Partial Module MOD_Supports
+    Public Enum DrawID
+        StressLine
     End Enum
 End Module
 End Namespace

@@ -77,4 +77,19 @@ Partial Module MOD_TiltMeter
         End Enum
     End Class
 End Module
+Partial Module MOD_TiltMeter
+    Public Enum Processed_Sensor_Result_Type
+        magnitude_deflection_XY
+        angle_deflection_deg
+    End Enum
+    Public Enum CONNECTION_TYPES
+        LocalFile
+    End Enum
+    Public Enum INSTRUMENT_TYPES
+        YieldPoint
+    End Enum
+    Public Enum INI_YIELD_POINT_INSTRUMENT_TYPE
+        INI_YIELD_POINT_INSTRUMENT_TYPE_STRAIN_GAUGE
+    End Enum
+End Module
 End Namespace

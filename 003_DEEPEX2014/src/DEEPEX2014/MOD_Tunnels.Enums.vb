@@ -13,4 +13,16 @@ Partial Module MOD_Tunnels
         End Enum
     End Class
 End Module
+Partial Module MOD_Tunnels
+    Public Enum TECGeometryType
+        CIRCULAR
+        HORSESHOE
+        GENERIC
+        BOX_RECTANGULAR
+        GENERIC_NOLINING
+    End Enum
+    Public Enum TunnelModelDescriptionType
+        Reinforcement
+    End Enum
+End Module
 End Namespace

@@ -216,7 +216,7 @@ Partial Module MOD_WaleBeams
                 MyFS(JC) = FS_STR(JC)
                 ' Stages where the wall condition is Empty are flagged. Only the timber check
                 ' receives these flags.
-                If DS.Staging(0).S(JC).WallConditions = MOD_BaseLoadCase.Earth.Empty Then
+                If DS.Staging(0).S(JC).WallConditions = Earth.Empty Then
                     YesSecondaries(JC) = True
                 End If
             Next

@@ -7,4 +7,9 @@ Partial Module MOD_WaleBeams
         End Enum
     End Class
 End Module
+Partial Module MOD_WaleBeams
+    Public Enum Earth
+        Empty
+    End Enum
+End Module
 End Namespace

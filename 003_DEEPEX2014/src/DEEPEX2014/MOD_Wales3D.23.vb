@@ -209,13 +209,13 @@ Partial Module MOD_Wales3D
                     ' Colour and section follow the component type on this side. Unknown types
                     ' fall back to yellow and the main section.
                     Select Case ipntJoint_TypeBefore
-                        Case htgc_ElementType.HYDcomponentTypes.hydOutBeam
+                        Case HYDcomponentTypes.hydOutBeam
                             brushS = Drawing.Brushes.Red
                             sectionH = WaleH.HYDout
-                        Case htgc_ElementType.HYDcomponentTypes.hydInnBeam
+                        Case HYDcomponentTypes.hydInnBeam
                             brushS = Drawing.Brushes.Yellow
                             sectionH = WaleH.HYDinn
-                        Case htgc_ElementType.HYDcomponentTypes.hydTransBeam
+                        Case HYDcomponentTypes.hydTransBeam
                             brushS = Drawing.Brushes.Orange
                             sectionH = WaleH.TRANS
                         Case Else
@@ -258,7 +258,7 @@ Partial Module MOD_Wales3D
                             ' assumes Linner < Lbase < Louter. With Linner 0.2, Lbase 0.4, Louter
                             ' 0.6 and Ltrans 0.3, base and outer both become 0.2. If Ltrans is
                             ' below Linner, this side is skipped and no path is added.
-                            If ipntJoint_TypeBefore = htgc_ElementType.HYDcomponentTypes.hydTransBeam Then
+                            If ipntJoint_TypeBefore = HYDcomponentTypes.hydTransBeam Then
                                 If WaleH.Ltrans < LinnerH Then
                                     Exit Select
                                 ElseIf WaleH.Ltrans < Lbase_H Then

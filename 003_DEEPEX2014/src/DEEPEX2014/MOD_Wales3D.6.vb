@@ -685,7 +685,7 @@ Partial Module MOD_Wales3D
                 If mysteelConnections.Count > 0 Then
 
                     For Each conn In mysteelConnections
-                        If conn.STRUT_TAG_TYPE = MOD_DrawingBrushes.ElementTagType.WALE Then
+                        If conn.STRUT_TAG_TYPE = ElementTagType.WALE Then
                             SteelConnectionDraw.DrawConnectionPlan(conn, True, g, MyG, Xo, Yo, MyN, OptDrawSteelJoints, P3.Frame3DisCalculated)
                         End If
                     Next

@@ -18,4 +18,23 @@ Partial Module MOD_Wales3D
         TipToTip
     End Enum
 End Module
+Partial Module MOD_Wales3D
+    Public Enum WaleJointTypes
+        cutWithWeb
+        platesFitBothOuter
+        platesFitSectionWeb
+        plateFitBottom
+        platesFitWithConstantLen
+    End Enum
+End Module
+Partial Module MOD_Wales3D
+    Public Enum HYDcomponentTypes
+        hydInnBeam
+        hydOutBeam
+        hydTransBeam
+    End Enum
+    Public Enum ElementTagType
+        WALE
+    End Enum
+End Module
 End Namespace

@@ -47,15 +47,15 @@ Partial Module MOD_WallElements
             'Find starting points - Basement slab or walls or grades
             WallLengthInExcavation = 0
             Select Case WSEC.WallType
-                Case ModGlobals.eWallType.Soldier_Beams_and_Panels,
-                    ModGlobals.eWallType.Soldier_Beams_and_Lagging,
-                    ModGlobals.eWallType.Secant_Piles,
-                    ModGlobals.eWallType.Tangent_Piles
+                Case MOD_Walls.Wall.eWallType.Soldier_Beams_and_Panels,
+                    MOD_Walls.Wall.eWallType.Soldier_Beams_and_Lagging,
+                    MOD_Walls.Wall.eWallType.Secant_Piles,
+                    MOD_Walls.Wall.eWallType.Tangent_Piles
                     ' The extra length below grade is W x LxUnbraced_Subgrade, so W 0.6 with a
                     ' factor of 2 gives 1.2. It stays 0 for other wall types, and for these four
                     ' types when reinforcement is used.
                     If WSEC.UseReinforcement = False Then WallLengthInExcavation = WSEC.W * WSEC.LxUnbraced_Subgrade
-                Case ModGlobals.eWallType.Soldier_Pile_Wall
+                Case MOD_Walls.Wall.eWallType.Soldier_Pile_Wall
                     WallLengthInExcavation = WSEC.W * WSEC.LxUnbraced_Subgrade
             End Select
             If WallLengthInExcavation > 0 Then

@@ -422,7 +422,7 @@ Partial Module MOD_WallPerimeters
                     SEGS.Item(j).EndPT.N1 = PER.N1(j + 1)
                     SEGS.Item(j).EndPT.IsVAR = PER.IsVAR(j + 1)
                     SEGS.Item(j).EndPT.NodeTAG = PER.PTS.Item(j + 1).NodeTAG
-                    SEGS.Item(j).ToeType = ToeHeightSegment.TOE_BOT_PT.BOT1TOE2
+                    SEGS.Item(j).ToeType = TOE_BOT_PT.BOT1TOE2
                 Next
                 'CLOSED PERIMETER ADD LAST SEGMENT
                 If Not P3.Perimeters3D(iPER).IsOpen Then
@@ -435,7 +435,7 @@ Partial Module MOD_WallPerimeters
                     SEGS.Item(j).EndPT.N1 = PER.N1(0)
                     SEGS.Item(j).EndPT.IsVAR = PER.IsVAR(0)
                     SEGS.Item(j).EndPT.NodeTAG = PER.PTS.Item(0).NodeTAG
-                    SEGS.Item(j).ToeType = ToeHeightSegment.TOE_BOT_PT.BOT1TOE2
+                    SEGS.Item(j).ToeType = TOE_BOT_PT.BOT1TOE2
 
                 End If
 
@@ -477,7 +477,7 @@ Partial Module MOD_WallPerimeters
                     SEGS.Item(ips).EndPT.N1 = PER.N1(j + 1)
                     SEGS.Item(ips).EndPT.IsVAR = PER.IsVAR(j + 1)
                     SEGS.Item(ips).EndPT.NodeTAG = PER.PTS.Item(j + 1).NodeTAG
-                    SEGS.Item(ips).ToeType = ToeHeightSegment.TOE_BOT_PT.BOT1TOE2
+                    SEGS.Item(ips).ToeType = TOE_BOT_PT.BOT1TOE2
                 Next
                 'CLOSED PERIMETER ADD LAST SEGMENT
                 If OptClose Then
@@ -497,7 +497,7 @@ Partial Module MOD_WallPerimeters
                             SEGS.Item(ips).EndPT.N1 = PER.N1(iPT1)
                             SEGS.Item(ips).EndPT.IsVAR = PER.IsVAR(iPT1)
                             SEGS.Item(ips).EndPT.NodeTAG = PER.PTS.Item(iPT1).NodeTAG
-                            SEGS.Item(ips).ToeType = ToeHeightSegment.TOE_BOT_PT.BOT1TOE2
+                            SEGS.Item(ips).ToeType = TOE_BOT_PT.BOT1TOE2
                         Else
                             ips = SEGS.Count - 1
                             SEGS.Item(ips).Name = "WN" & ips
@@ -507,7 +507,7 @@ Partial Module MOD_WallPerimeters
                             SEGS.Item(ips).EndPT.N1 = PER.N1(iPT2)
                             SEGS.Item(ips).EndPT.IsVAR = PER.IsVAR(iPT2)
                             SEGS.Item(ips).EndPT.NodeTAG = PER.PTS.Item(iPT2).NodeTAG
-                            SEGS.Item(ips).ToeType = ToeHeightSegment.TOE_BOT_PT.BOT1TOE2
+                            SEGS.Item(ips).ToeType = TOE_BOT_PT.BOT1TOE2
 
                         End If
                     End If

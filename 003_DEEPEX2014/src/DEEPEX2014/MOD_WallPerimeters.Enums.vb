@@ -8,4 +8,9 @@ Partial Module MOD_WallPerimeters
         LinearArchAlongWall_Corner
     End Enum
 End Module
+Partial Module MOD_WallPerimeters
+    Public Enum TOE_BOT_PT
+        BOT1TOE2
+    End Enum
+End Module
 End Namespace

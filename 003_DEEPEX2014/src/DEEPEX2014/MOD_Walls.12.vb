@@ -263,10 +263,10 @@ Partial Module MOD_Walls
         ' and gSteel as they were.
         If MyVer <= 8.062 Then
             Select Case P3.GeneralInfo.UnitSystem
-                Case MOD_projectInfo.Project.UnitsSystem.International
+                Case eUnitSystem.International
                     W.gConc = 0.15
                     W.gSteel = 0.49
-                Case MOD_projectInfo.Project.UnitsSystem.English
+                Case eUnitSystem.English
                     W.gConc = 25
                     W.gSteel = 76.9
             End Select

@@ -36,7 +36,7 @@ Partial Module MOD_Walls
         ' before factoring.
         FcTen_Hoop = Wsec.Fc * Wsec.FcTP / 100
         kE = 1
-        If (MyI.UnitSystem = WResults.enumUnitSystem.ENGLISH) Then
+        If (MyI.UnitSystem = MOD_3D_Project.enumUnitSystem.ENGLISH) Then
             kE = 144
         Else
             kE = MyI.ConvE

@@ -233,19 +233,19 @@ Partial Module MOD_Walls
                 ReturnKrWallConnections *= 7 / 10
             End If
             Select Case WallType
-                Case MVC.General2.clsPileType.TC_ARRAY
+                Case clsPileType.TC_ARRAY
                     ReturnKrWallConnections /= 10 ^ 5
 
-                Case MVC.General2.clsPileType.BC_WALL
+                Case clsPileType.BC_WALL
                     ReturnKrWallConnections /= 10 ^ 5
 
-                Case MVC.General2.clsPileType.SHEET
+                Case clsPileType.SHEET
                     ReturnKrWallConnections /= 10 ^ 4
 
-                Case MVC.General2.clsPileType.STRUTS
+                Case clsPileType.STRUTS
                     'nothing will go here but I put this to show convention would be using the struts
 
-                Case MVC.General2.clsPileType.SOLDIER_PILE_DEFLECTION_DEPENDANT
+                Case clsPileType.SOLDIER_PILE_DEFLECTION_DEPENDANT
                     'nothing will go here but I put this to show convention would be using the struts
                 Case Else
                     ReturnKrWallConnections /= 10 ^ 5

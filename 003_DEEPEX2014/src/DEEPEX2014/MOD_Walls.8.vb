@@ -718,7 +718,7 @@ Public Sub Vcapacity_PlainPileWall(ByRef MyN As Integer, ByRef MyW As Wall, ByRe
 
             ' Run for every stage after the redesign, because the section has changed and the
             ' stored capacities of earlier stages are out of date.
-            Call OBJ_MOD_WallTemplate.Update_WallCapacity_M(MyWres.RES, Fdummy, J, MyI, DS.Staging(Windex).MyWall, ST(J), DS,
+            Call MOD_Walls.Update_WallCapacity_M(MyWres.RES, Fdummy, J, MyI, DS.Staging(Windex).MyWall, ST(J), DS,
                                         P3.Concrete, P3.RebarSteel, MyWsec, False, dummy11, FS, P3, MyUnbraced, Windex)
         Next
 

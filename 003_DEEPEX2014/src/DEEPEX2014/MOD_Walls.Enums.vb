@@ -65,6 +65,11 @@ Partial Module MOD_Walls
         End Enum
         Public Enum eWallType
             Curtain
+            Secant_Piles
+            Soldier_Beams_and_Lagging
+            Soldier_Beams_and_Panels
+            Soldier_Pile_Wall
+            Tangent_Piles
         End Enum
         Public Enum wTypes
             rectangular
@@ -77,5 +82,37 @@ Partial Module MOD_Walls
             combinedsheet
         End Enum
     End Class
+End Module
+Partial Module MOD_Walls
+    Public Enum clsPileType
+        TC_ARRAY
+        BC_WALL
+        SHEET
+        ELEMENT
+        SOLDIER_PILE_DEFLECTION_DEPENDANT
+        STRUTS
+        SUPER_SHEET
+        BOX_SHEET
+        VINYL
+        COMPOSITE_SHEET
+    End Enum
+    Public Enum Sezione_Palo
+        CIRCOLARE
+        QUADRATA
+        INTERSECATA
+    End Enum
+    Public Enum eTypeOfWall
+        Berm
+        Vault_Complex
+    End Enum
+    Public Enum Lagging_Material
+        LAG_TIMBER
+        LAG_CONC
+        LAG_STEEL
+    End Enum
+    Public Enum ShapeTypeEnum
+        HelicalPile
+        SteelSheetPileWall
+    End Enum
 End Module
 End Namespace

@@ -112,7 +112,7 @@ Partial Module MOD_WavePressures
 
 
             Select Case Method_Seaward
-                Case MODsettings.WaveBaseMethod.Sainflou_McConnell '"Sainflou & McConnell"
+                Case WaveBaseMethod.Sainflou_McConnell '"Sainflou & McConnell"
                     'the horizontal component of the wave force is given by relation using a wave height that produces a wave pressure of zero at high tide level 
                     ho_seaward = Return_ho_Sainflou_McConnell(Hinc, Lwave, d_water, MyXML, DS.ProjectInfo)
 

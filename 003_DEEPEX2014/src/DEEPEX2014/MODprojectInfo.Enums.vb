@@ -53,6 +53,10 @@ Partial Module MODprojectInfo
         SI_Metric = 2
         MetricSI = 2
         mm = 2
+        Imperial = 1
+        FEET = 1
+        SI_kN_m = 2
+        International = 2
     End Enum
 End Module
 End Namespace

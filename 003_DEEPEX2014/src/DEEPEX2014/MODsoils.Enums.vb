@@ -52,4 +52,35 @@ Partial Module MODsoils
         HoekBrown
     End Enum
 End Module
+Partial Module MODsoils
+    Public Enum BarAV_Compute_Enum
+        HoekBrownBarAV
+        Eberhardt2015
+        SGI2
+    End Enum
+    Public Enum GEOMATERIAL_MODELS
+        PM4Silt
+        PM4Sand
+        PM4Tailings
+    End Enum
+    Public Enum AnisotropyModels
+        Isotropic
+        EllipseFunct
+        Discrete
+    End Enum
+    Public Enum ModelTypes
+        Elastic
+        StressDependentPower
+        StressDependentHyperbolic
+    End Enum
+    Public Enum Soil_Type_Info
+        GeoGridSoil
+    End Enum
+    Public Enum For_Next
+        GetTextToCharNew
+    End Enum
+    Public Enum Define_p_yCurveMethods
+        API
+    End Enum
+End Module
 End Namespace

@@ -31,4 +31,25 @@ Partial Module ModMain
         End Enum
     End Structure
 End Module
+Partial Module ModMain
+    Public Enum enum_StripSupportType
+        Anchor
+        Displacement_Link
+        Curved_Displacement_Link
+        Rotational_Link
+        SpringX
+        StrutFR
+        SpringFR
+    End Enum
+    Public Enum SurfaceInfiltrationModeType
+        SoilResidual
+        UserDefined
+        SWCCIntersection
+    End Enum
+    Public Enum enum_PrescribedDirection
+        HORIZONTAL_DISPLACEMENT
+        ROTATIONAL_DISPLACEMENT
+        BENDING_MOMENT
+    End Enum
+End Module
 End Namespace

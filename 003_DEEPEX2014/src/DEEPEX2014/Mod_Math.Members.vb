@@ -1,6 +1,11 @@
 ' Members of Mod_Math that callers name and no file held, written from their callers.
 Namespace DEEPEX2014
 Partial Module Mod_Math
+    Public Const DBL_PI As Double = Math.PI
+    Public Const DBL_2PI As Double = 2 * Math.PI
+    Public Const DBL_HALF_PI As Double = Math.PI / 2
+    Public Const PI_OVER_TWO As Double = Math.PI / 2
+    Public Const HPI As Double = Math.PI / 2
 
     ''' <summary>
     ''' Intersection of two infinite lines, each given by a point and a slope. With Line2Vertical

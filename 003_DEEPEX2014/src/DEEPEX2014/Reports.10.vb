@@ -68,7 +68,7 @@ Partial Module Reports
                             ' Values are rounded to 3 decimals, e.g. 0.45678 becomes 0.457.
                             .SetDimensions(myWidth, myHeight, myDiameter, NumStages, ds, ds.Supports(i))
 
-                            If WaleSupports(ds.Supports(i).Index).Type = WaleTypes.Box Then
+                            If WaleSupports(ds.Supports(i).Index).Type = WaleSection.WaleType.Box Then
                                 temp = "Box wale " & Math.Round(myWidth, 3) & Project3D.GeneralInfo.UnitL & _
                                     "x" & Math.Round(myHeight, 3) & Project3D.GeneralInfo.UnitL
 

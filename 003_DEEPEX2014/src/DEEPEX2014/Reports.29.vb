@@ -96,7 +96,7 @@ Partial Module Reports
 
                             End If
 
-                            If WS.BM.Type = SteelSheetPile.TypeOfBox.eNullWaleBeam Then X.addLines(0, lstr(3226), SECTION_TEXT_FONT)
+                            If WS.BM.Type = TypeOfBox.eNullWaleBeam Then X.addLines(0, lstr(3226), SECTION_TEXT_FONT)
 
 
                             ' There are 18 columns (0 to 17), and TBwidth and the first dimension

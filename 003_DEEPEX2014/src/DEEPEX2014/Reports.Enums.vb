@@ -185,4 +185,46 @@ Partial Module Reports
         sector_topogroups_report
     End Enum
 End Module
+Partial Module Reports
+    Public Enum EEmbankmentLoadType
+        AREMA
+        Boussinesq
+        One_Way
+        Two_Way
+    End Enum
+    Public Enum BuildingDamageAnalysisMode_enum
+        Damage_none
+        Damage_From3D
+        Damage_WallLength
+    End Enum
+    Public Enum TopoMapType
+        GMP
+    End Enum
+    Public Enum SUBWAY_CALCULATION_TYPE
+        DO_NOT_PERFORM
+        PERFORM_ROUTINGS
+    End Enum
+    Public Enum ConstructionTypes
+        TemporaryAnchoredWall
+    End Enum
+    Public Enum enumProjectType
+        Way
+    End Enum
+    Public Enum enumJackType
+        MechanicalJack
+    End Enum
+    Public Enum APP_INTERACTION_TYPE
+        XYGRID_LINES
+    End Enum
+End Module
+Partial Module Reports
+    Public Enum enumLibBMType
+        Deep4Pledge
+        ExcavationBracing
+        H_Bearing_Pile
+    End Enum
+    Public Enum TypeOfBox
+        eNullWaleBeam
+    End Enum
+End Module
 End Namespace

@@ -83,7 +83,7 @@ Partial Public Class FRM_Wizard
         ' SI gets its own defaults; every other unit system falls to Case Else and gets the second
         ' set.
         Select Case MyI.UnitSystem
-            Case MOD_1_UNITS.UNITSYSTEMS.SI
+            Case eUnitSystem.SI
                 TXT_BarrierBase.Text = 8
                 TXT_BarrierH.Text = ProblemType_TopDown
                 TXT_BarrierStickup.Text = 3

@@ -291,7 +291,7 @@ Module MOD_SubwayOperationsCalculator
             ' Scales the yearly distance to the unit of the per-km or per-mile rates. 0.001
             ' applies to metric, and 0.0001893939… is 1 / 5280 for English units.
             Dim CUS As Double = 0.001 'drmb
-            If MyI.UnitSystem = ENUM_UNIT_SYSTEM.ENGLISH Then CUS = 0.0001893939393939394R 'miles in drm
+            If MyI.UnitSystem = eUnitSystem.ENGLISH Then CUS = 0.0001893939393939394R 'miles in drm
             CY1.TrainTravelCost = CUS * AnnualTrainTravel * (SC.TravelCostPerTrainPerKMorMile + cperc * SC.TravelCostPerCoachPerKMorMile)
             CY1.TrainTotalOperatingCost = CUS * AnnualTrainTravel * (SC.TotalOperatingCostPerTrainPerKMorMile + cperc * SC.TotalOperatingCostPerTrainPerKMorMile)
             CY1.TunnelMaintenanceCost = LTUNNELS * SC.TunnelMaintenanceCostPerUnitLength

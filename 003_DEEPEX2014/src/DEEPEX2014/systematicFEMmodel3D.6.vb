@@ -124,7 +124,7 @@ Partial Class systematicFEMmodel3D
         Dim direction As Double = 1.0
         ' VerticalDown and HorizontalBack loads are negated before being placed in their component
         ' slot.
-        If q.ForceType = MOD_CompositeBeams.eCBload.VerticalDown Or q.ForceType = MOD_CompositeBeams.eCBload.HorizontalBack Then direction = -1
+        If q.ForceType = eCBload.VerticalDown Or q.ForceType = eCBload.HorizontalBack Then direction = -1
         For jk = 0 To Nstages
             pl(jk) = direction * q.Load(jk).q1
         Next
@@ -142,17 +142,17 @@ Partial Class systematicFEMmodel3D
 
         ' pl goes into one of six component slots chosen by ForceType, and dl, all zeros, fills
         ' the rest. A ForceType not listed here adds no line load.
-        If q.ForceType = MOD_CompositeBeams.eCBload.VerticalUP Then
+        If q.ForceType = eCBload.VerticalUP Then
             slb.AddLineLoad(New FEslabLineLoad3D(q.x1, q.y1, zslab, q.x2, q.y2, zslab, pl, dl, dl, dl, dl, dl, activeL, 100))
-        ElseIf q.ForceType = MOD_CompositeBeams.eCBload.HorizontalQuLine Then
+        ElseIf q.ForceType = eCBload.HorizontalQuLine Then
             slb.AddLineLoad(New FEslabLineLoad3D(q.x1, q.y1, zslab, q.x2, q.y2, zslab, dl, pl, dl, dl, dl, dl, activeL, 100))
-        ElseIf q.ForceType = MOD_CompositeBeams.eCBload.VerticalDown Then
+        ElseIf q.ForceType = eCBload.VerticalDown Then
             slb.AddLineLoad(New FEslabLineLoad3D(q.x1, q.y1, zslab, q.x2, q.y2, zslab, dl, dl, pl, dl, dl, dl, activeL, 100))
-        ElseIf q.ForceType = MOD_CompositeBeams.eCBload.HorizontalBack Then
+        ElseIf q.ForceType = eCBload.HorizontalBack Then
             slb.AddLineLoad(New FEslabLineLoad3D(q.x1, q.y1, zslab, q.x2, q.y2, zslab, dl, dl, dl, pl, dl, dl, activeL, 100))
-        ElseIf q.ForceType = MOD_CompositeBeams.eCBload.PointForce Then
+        ElseIf q.ForceType = eCBload.PointForce Then
             slb.AddLineLoad(New FEslabLineLoad3D(q.x1, q.y1, zslab, q.x2, q.y2, zslab, dl, dl, dl, dl, pl, dl, activeL, 100))
-        ElseIf q.ForceType = MOD_CompositeBeams.eCBload.HorizontalFront Then
+        ElseIf q.ForceType = eCBload.HorizontalFront Then
             slb.AddLineLoad(New FEslabLineLoad3D(q.x1, q.y1, zslab, q.x2, q.y2, zslab, dl, dl, dl, dl, dl, pl, activeL, 100))
         End If
 
@@ -225,7 +225,7 @@ Partial Class systematicFEMmodel3D
         Dim Ewall = project.Concrete(b.ConcMatIndex).E
         ' Imperial projects divide the modulus by the square of ConvDX; all others scale it by
         ' ConvE.
-        If project.GeneralInfo.UnitSystem = MOD_TopoMark.eTopoUnits.Imperial Then
+        If project.GeneralInfo.UnitSystem = eUnitSystem.Imperial Then
             Ewall /= (project.GeneralInfo.ConvDX) ^ 2
         Else
             Ewall *= project.GeneralInfo.ConvE
@@ -292,7 +292,7 @@ Partial Class systematicFEMmodel3D
     Public Function getWalerSectionTo3Dgraphics(ByRef waleIndex As Integer) As Graphics3DbeamSection
         Dim b As Double
         Dim newGraphics As Graphics3DbeamSection = Nothing
-        If project.WaleSections(waleIndex).Type = MOD_TopoMark.eSectionType.Beam Then
+        If project.WaleSections(waleIndex).Type = eSectionType.Beam Then
 
             ' Rotation is stored in degrees, so 90 becomes pi/2; the shape is then drawn turned a
             ' further pi/2.
@@ -310,8 +310,8 @@ Partial Class systematicFEMmodel3D
 
             End If
 
-        ElseIf project.WaleSections(waleIndex).Type = MOD_TopoMark.eSectionType.Slab Then
-            If project.WaleSections(waleIndex).SL.Type = MOD_TopoMark.eSheetPileType.FlatHot Then
+        ElseIf project.WaleSections(waleIndex).Type = eSectionType.Slab Then
+            If project.WaleSections(waleIndex).SL.Type = eSheetPileType.FlatHot Then
                 newGraphics = New Gr3D_rectangular(project.WaleSections(waleIndex).SL.Bf * project.GeneralInfo.ConvDX, project.WaleSections(waleIndex).SL.H * project.GeneralInfo.ConvDX, Math.PI / 2, Drawing.Color.LightGray)
             End If
         End If
@@ -332,7 +332,7 @@ Partial Class systematicFEMmodel3D
     Public Function getWalerDepth(ByRef waleIndex As Integer) As Double
         Dim out As Double
 
-        If project.WaleSections(waleIndex).Type = MOD_TopoMark.eSectionType.Beam Then
+        If project.WaleSections(waleIndex).Type = eSectionType.Beam Then
             If project.WaleSections(waleIndex).BM.Type = MOD_SteelBeams.eSteelBeamShape.Ibeam Then
                 out = project.WaleSections(waleIndex).BM.D * project.GeneralInfo.ConvDX
             ElseIf project.WaleSections(waleIndex).BM.Type = MOD_SteelBeams.eSteelBeamShape.rectangular Then
@@ -347,8 +347,8 @@ Partial Class systematicFEMmodel3D
                 out = project.WaleSections(waleIndex).BM.D * project.GeneralInfo.ConvDX
             End If
 
-        ElseIf project.WaleSections(waleIndex).Type = MOD_TopoMark.eSectionType.Slab Then
-            If project.WaleSections(waleIndex).SL.Type = MOD_TopoMark.eSheetPileType.FlatHot Then
+        ElseIf project.WaleSections(waleIndex).Type = eSectionType.Slab Then
+            If project.WaleSections(waleIndex).SL.Type = eSheetPileType.FlatHot Then
                 out = project.WaleSections(waleIndex).SL.H * project.GeneralInfo.ConvDX
             Else
                 out = project.WaleSections(waleIndex).SL.H * project.GeneralInfo.ConvDX

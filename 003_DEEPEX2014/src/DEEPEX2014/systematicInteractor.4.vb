@@ -40,7 +40,7 @@ Partial Class systematicInteractor
                     End If
                 End If
                 Select Case sup.Type
-                    Case MOD_GLOBAL_VARIABLES.SupportType.TieRod
+                    Case MOD_Supports.SupportType.TieRod
 
                         If sup.WallIndex > -1 Then
                             Dim EA As Double = DS.GetTiebackEA(sup, True, Project3D.Tiebacks, Project3D.RebarSteel)
@@ -90,7 +90,7 @@ Partial Class systematicInteractor
                             Supports.Add(New FE_Support)
                         End If
 
-                    Case MOD_GLOBAL_VARIABLES.SupportType.Strut
+                    Case MOD_Supports.SupportType.Strut
                         Dim EA = DS.GetStrutRakerEA(sup, True, Project3D.Struts, Project3D.Steel)
                         Dim EI = DS.GetStrutRakerEI(sup, True, Project3D.Struts, Project3D.Steel)
                         If EA = 0 Or EI = 0 Then
@@ -128,7 +128,7 @@ Partial Class systematicInteractor
                         Else
                             Supports.Add(New FE_Support)
                         End If
-                    Case MOD_GLOBAL_VARIABLES.SupportType.Ram
+                    Case MOD_Supports.SupportType.Ram
 
                         Dim EA = DS.GetStrutRakerEA(sup, True, Project3D.Struts, Project3D.Steel)
                         If EA = 0 Then
@@ -159,7 +159,7 @@ Partial Class systematicInteractor
                         Else
                             Supports.Add(New FE_Support)
                         End If
-                    Case MOD_GLOBAL_VARIABLES.SupportType.Slab
+                    Case MOD_Supports.SupportType.Slab
                         Dim EI = MOD_PARATIE.SLAB_SUPPORT_EI(sup, P3.Slabs(sup.Index), DS.MyInfo, True)
                         Dim EA = MOD_PARATIE.SLAB_SUPPORT_EA(sup, P3.Slabs(sup.Index), DS.MyInfo)
                         ' Slab width per unit spacing, e.g. W 2 and S 4 give 0.5. S = 0 gives an
@@ -205,7 +205,7 @@ Partial Class systematicInteractor
                         Else
                             Supports.Add(New FE_Support)
                         End If
-                    Case MOD_GLOBAL_VARIABLES.SupportType.Spring
+                    Case MOD_Supports.SupportType.Spring
                         If sup.WallIndex > -1 Then
                             ' Coordinates are rounded to TolGeo decimal digits, which must lie in
                             ' 0..15 for Math.Round. A fixed spring of 10,000,000 acts along the
@@ -216,7 +216,7 @@ Partial Class systematicInteractor
                         Else
                             Supports.Add(New FE_Support)
                         End If
-                    Case MOD_GLOBAL_VARIABLES.SupportType.ELspring
+                    Case MOD_Supports.SupportType.ELspring
                         If sup.WallIndex > -1 Then
 
                             ' The input stiffness is converted with ConvLD before being split by
@@ -231,7 +231,7 @@ Partial Class systematicInteractor
                         Else
                             Supports.Add(New FE_Support)
                         End If
-                    Case MOD_GLOBAL_VARIABLES.SupportType.WaleBeam
+                    Case MOD_Supports.SupportType.WaleBeam
                         If sup.WallIndex > -1 Then
                             Dim errormessage As String
                             Dim kT = MOD_WaleBeams.WaleSupports(sup.Index).ReturnEquivalentLateralSpringStiffness(DS.ProjectInfo, P3.WaleSections, P3.HydraulicWalers, errormessage, P3)
@@ -244,7 +244,7 @@ Partial Class systematicInteractor
                             Supports.Add(New FE_Support)
                         End If
 
-                    Case MOD_GLOBAL_VARIABLES.SupportType.Anchor
+                    Case MOD_Supports.SupportType.Anchor
 
                         If sup.WallIndex > -1 Then
 
@@ -268,8 +268,8 @@ Partial Class systematicInteractor
                         End If
 
 
-                    Case MOD_GLOBAL_VARIABLES.SupportType.soldier, MOD_GLOBAL_VARIABLES.SupportType.slurrypanel,
-                          MOD_GLOBAL_VARIABLES.SupportType.RCpile
+                    Case MOD_Supports.SupportType.soldier, MOD_Supports.SupportType.slurrypanel,
+                          MOD_Supports.SupportType.RCpile
                         If sup.WallIndex > -1 Then
                             Dim k As Double
 

@@ -280,7 +280,7 @@ Public Class FRM_femOn3D
 
 
     Private Sub glcontrol1_MouseDown(sender As Object, e As MouseEventArgs) Handles glcontrol1.MouseDown
-        If e.Button = Forms.MouseButtons.Left Then
+        If e.Button = MouseButtons.Left Then
             rotatingModel = True
             initialMousePosition.x = e.X
             initialMousePosition.y = e.Y
@@ -288,13 +288,13 @@ Public Class FRM_femOn3D
             PreviousStepMousePosition.y = e.Y
         End If
 
-        If e.Button = Forms.MouseButtons.Right Then
+        If e.Button = MouseButtons.Right Then
             rotatingModelonY = True
             initialMousePosition.x = e.X
             initialMousePosition.y = e.Y
             PreviousStepMousePosition.x = e.X
             PreviousStepMousePosition.y = e.Y
-        ElseIf e.Button = Forms.MouseButtons.Middle Then
+        ElseIf e.Button = MouseButtons.Middle Then
             ' The pan directions are computed once at press, so the whole drag pans along the view
             ' axes of that moment.
             calculateMovingVectors(Camera, target, leftright, updown)

@@ -808,7 +808,7 @@ SetSection:
             ' Type 4 walls are offset by their full width instead of half.
             If MyW.WallType = 4 Then c = -MyW.W
 
-            DrawTopViewRenveVo.DrawPlan_WallALL(MyGrafx, MyWi, MyW, graphs, b, a, 0, 0, PIC_DRAW.BackColor, MyP, 0.0, c, 0.0, 0.0, False, 0, 0, MyFont2, False, Nothing, False, Project3D)
+            DrawTopViewDeepEX.DrawPlan_WallALL(MyGrafx, MyWi, MyW, graphs, b, a, 0, 0, PIC_DRAW.BackColor, MyP, 0.0, c, 0.0, 0.0, False, 0, 0, MyFont2, False, Nothing, False, Project3D)
 
         Catch ex As Exception
 

@@ -90,7 +90,7 @@ Partial Module MOD_BasalFS
 
                     mySoil = SoilAt_XYZ(MyN, MyW.RES.x, MyW.RES.EL(iL), ST, MyB, DS.Staging(Windex).MyWall, MySoils, tempUserCode, False, DS, False, False, False, P3.Slabs, P3, 0)
 
-                    If mySoil.SoilType <> SoilsManagement.Groups.Rock Then
+                    If mySoil.SoilType <> Groups.Rock Then
                         nLayers = nLayers + 1
                         ' nLayers starts at -1, so the first non-rock node fills index 0 and each
                         ' later one grows the arrays by one.
@@ -145,7 +145,7 @@ Partial Module MOD_BasalFS
                         mySoil = SoilAt_XYZ(MyN, ST.SurfaceR(0).X, MyW.RES.EL(iL), ST, MyB, DS.Staging(Windex).MyWall, MySoils, tempUserCode, False, DS, False, False, False, P3.Slabs, P3, 0)
                     End If
 
-                    If mySoil.SoilType <> SoilsManagement.Groups.Rock Then
+                    If mySoil.SoilType <> Groups.Rock Then
                         nLayers = nLayers + 1
                         ReDim Preserve ccc(nLayers)
                         ReDim Preserve FRR(nLayers)
@@ -200,7 +200,7 @@ Partial Module MOD_BasalFS
                     ELLN = MyW.RES.EL(0) - H_exc - Dexc
                     mySoil = SoilAt_XYZ(MyN, MyW.RES.x, ELLN, ST, MyB, DS.Staging(Windex).MyWall, MySoils, tempUserCode, False, DS, False, False, False, P3.Slabs, P3, 0)
 
-                    If mySoil.SoilType <> SoilsManagement.Groups.Rock Then
+                    If mySoil.SoilType <> Groups.Rock Then
                         nLayers = nLayers + 1
                         ReDim Preserve ccc(nLayers)
                         ReDim Preserve FRR(nLayers)

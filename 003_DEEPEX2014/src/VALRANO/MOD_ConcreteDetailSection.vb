@@ -149,13 +149,13 @@ Partial Module MOD_ConcreteDetailSection
         Sub SetPolySteelBeamPositioned(ByRef C As ConcreteSection, ByRef PB As PositionedSteelBeam, ByRef MyPOL As classPolygonSlice, ByRef OptReslice As Boolean)
             '###################################################################################################################################################################
             Select Case PB.BM.Type
-                Case ConcreteSections.BeamTypes.HBEAM
+                Case BeamTypes.HBEAM
                     Call SetPolyHbeam(MyPOL, MyPoly, PB, 1, OptReslice)
-                Case ConcreteSections.BeamTypes.CBEAM
+                Case BeamTypes.CBEAM
                     Call SetPolyCbeam(MyPOL, MyPoly, PB, 1, OptReslice, 0)
-                Case ConcreteSections.BeamTypes.HOLLOWTUBE
+                Case BeamTypes.HOLLOWTUBE
                     Call SetPolyHS(MyPOL, MyPoly, PB, 1, OptReslice)
-                Case ConcreteSections.BeamTypes.Pipe
+                Case BeamTypes.Pipe
                     Call SetPolyPipe(MyPOL, MyPoly, PB, 1, OptReslice)
             End Select
         End Sub
@@ -167,13 +167,13 @@ Partial Module MOD_ConcreteDetailSection
         Sub SetPolySteelBeamPositioned(ByRef C As ConcreteSection, ByRef PB As PositionedSteelBeam, ByRef MyPOL As classPolygonSlice, ByRef OptReslice As Boolean, ByRef GENpol As classPolygonSlice, ByRef THETAradBase As Double)
             '###################################################################################################################################################################
             Select Case PB.BM.Type
-                Case ConcreteSections.BeamTypes.HBEAM
+                Case BeamTypes.HBEAM
                     Call SetPolyHbeam(MyPOL, GENpol, PB, 1, OptReslice, THETAradBase)
-                Case ConcreteSections.BeamTypes.CBEAM
+                Case BeamTypes.CBEAM
                     Call SetPolyCbeam(MyPOL, GENpol, PB, 1, OptReslice, THETAradBase)
-                Case ConcreteSections.BeamTypes.HOLLOWTUBE
+                Case BeamTypes.HOLLOWTUBE
                     Call SetPolyHS(MyPOL, GENpol, PB, 1, OptReslice, THETAradBase)
-                Case ConcreteSections.BeamTypes.Pipe
+                Case BeamTypes.Pipe
                     Call SetPolyPipe(MyPOL, GENpol, PB, 1, OptReslice)
             End Select
         End Sub

@@ -64,7 +64,7 @@ Partial Module MOD_DeepCalculator
 
         ' The same test picks the distribution branch below. When it is true, the ordinate comes
         ' from RM1 x Hexc, and M does not set it.
-        If MyST.Drive_KaTrap_UseHdefinition And MyST.Drive_PressureMethod = VTHwallTypeModule.WallDesignPressureMethod.Manual Then
+        If MyST.Drive_KaTrap_UseHdefinition And MyST.Drive_PressureMethod = WallDesignPressureMethod.Manual Then
             MyXML.Add_SimpleText("User defined trapezoid earth pressures from factor x Excavation Height for stage: " & MyST.Name)
         Else
             MyXML.Add_SimpleText("Calculate trapezoidal driving earth pressures from active x factor for stage: " & MyST.Name)
@@ -135,7 +135,7 @@ Partial Module MOD_DeepCalculator
         MyXML.Add_TwoParameterMultiply("User is assuming triangular portion at bottom H", "bot", Math.Round(HptrB, 2) & "%", " ", "H", "exc", Math.Round(_HtrB, 3), DS.ProjectInfo.UnitL)
 
         'DISTRIBUTION
-        If MyST.Drive_KaTrap_UseHdefinition And MyST.Drive_PressureMethod = VTHwallTypeModule.WallDesignPressureMethod.Manual Then
+        If MyST.Drive_KaTrap_UseHdefinition And MyST.Drive_PressureMethod = WallDesignPressureMethod.Manual Then
             '------'''approach to use 2-phase with existing ditribution--NEW FROM RM1 JULY 4, 2018
             FACT = MyST.Drive_TwoStep_RM1 * _Hexc
             ' In this branch the summed thrust and M are only reported. The ordinate is RM1 times

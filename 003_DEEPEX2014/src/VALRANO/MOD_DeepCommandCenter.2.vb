@@ -856,7 +856,7 @@ Partial Public Class DeepCommandCenters
 
             p.Path.Name += " " + CStr(id)
         End If
-        p.Path.Type = GeneralPath.PathType.PLAN
+        p.Path.Type = PathType.PLAN
         ' A ForceType of 0 or above replaces the PLAN type.
         If ForceType >= 0 Then
             p.Path.Type = ForceType

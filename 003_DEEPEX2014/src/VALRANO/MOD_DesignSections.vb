@@ -873,7 +873,7 @@ jcont2:
             S = S & " "
             PrintLine(nFILE, S)
             S = ""
-            S = S & WriteReadNonHelicalPileSections.writeNonHelicalSectionsXMLString(P3.NonHelicalSections) & vbCrLf
+            S = S & MOD_WriteReadNonHelicalPileSections.writeNonHelicalSectionsXMLString(P3.NonHelicalSections) & vbCrLf
             S = S & DAGGER_SYMBOL & vbCrLf
         End If
         If InputVersion >= 19.11 Then

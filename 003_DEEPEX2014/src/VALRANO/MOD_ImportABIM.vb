@@ -211,10 +211,10 @@ Module MOD_ImportABIM
             Dim W As String()
             W = S.Split(" ")
             ' The unit token is not inspected; the project is always metric.
-            P3.GeneralInfo.UnitSystem = UNITSABIM.METRIC
-            MyI.UnitSystem = UNITSABIM.METRIC
-            ResetProjectInfo(P3.GeneralInfo, UNITSABIM.METRIC)
-            ResetProjectInfo(MyI, UNITSABIM.METRIC)
+            P3.GeneralInfo.UnitSystem = eUnitSystem.METRIC
+            MyI.UnitSystem = eUnitSystem.METRIC
+            ResetProjectInfo(P3.GeneralInfo, eUnitSystem.METRIC)
+            ResetProjectInfo(MyI, eUnitSystem.METRIC)
         End Sub
         Private Sub ReadProjectLimits(ByRef S As String, ByRef MyI As ProjectInformation)
             Dim W As String()

@@ -17,7 +17,7 @@ Partial Module MOD_SoilCodes
         ' Cases 0 to 4 are written below, so after this call S1.S must hold at least five entries.
         S1.ResetCases(4)
         S1.HasGeneralCodeMode = True
-        S1.GeneralCodeMode = MOD_FENO.enumGeneralCodeMode.GEN_CALTRANS_2012_MULTIPLIER
+        S1.GeneralCodeMode = enumGeneralCodeMode.GEN_CALTRANS_2012_MULTIPLIER
         S1.Name = "CALTRANS LRFD (2012) x Approach "
 
         ' The pile resistance table is resized before SetDefaultServiceUSA fills S1.PileR, so the

@@ -134,8 +134,8 @@ Partial Module Reports
                 For ic = 0 To n
                     ' Or is not short-circuiting, so all three conditions are evaluated even when
                     ' the first is true.
-                    If H.MainStrutSection.BM.Type = MOD_StructureLib.enumLibBMType.Deep4Pledge Or H.MainStrutSection.BM.IsCustom = True Or _
-                    H.MainStrutSection.BM.Type = MOD_StructureLib.enumLibBMType.ExcavationBracing Then
+                    If H.MainStrutSection.BM.Type = enumLibBMType.Deep4Pledge Or H.MainStrutSection.BM.IsCustom = True Or _
+                    H.MainStrutSection.BM.Type = enumLibBMType.ExcavationBracing Then
                         arrMainSectProps(0, ic + 2) = H.MainStrutSection.Name : arrMainSectProps(1, ic + 2) = H.MainStrutSection.BM.Section : _
                         arrMainSectProps(2, ic + 2) = Round(H.MainStrutSection.BM.W, 1).ToString : arrMainSectProps(3, ic + 2) = Round(H.MainStrutSection.BM.A, 2).ToString : _
                         arrMainSectProps(4, ic + 2) = Round(H.MainStrutSection.BM.D, 1).ToString : arrMainSectProps(5, ic + 2) = Round(H.MainStrutSection.BM.tw, 3).ToString : _
@@ -145,7 +145,7 @@ Partial Module Reports
                         arrMainSectProps(12, ic + 2) = Round(H.MainStrutSection.BM.Iyy, 0).ToString : arrMainSectProps(13, ic + 2) = Round(H.MainStrutSection.BM.Syy, 1).ToString : _
                         arrMainSectProps(14, ic + 2) = Round(H.MainStrutSection.BM.rY, 2).ToString : arrMainSectProps(15, ic + 2) = Round(H.MainStrutSection.BM.rT, 2).ToString : _
                         arrMainSectProps(16, ic + 2) = Round(H.MainStrutSection.BM.Cw, 1).ToString : arrMainSectProps(17, ic + 2) = Round(H.MainStrutSection.BM.Fy, 1).ToString
-                    ElseIf H.MainStrutSection.BM.Type = MOD_StructureLib.enumLibBMType.H_Bearing_Pile Then
+                    ElseIf H.MainStrutSection.BM.Type = enumLibBMType.H_Bearing_Pile Then
                         ' H-piles use the library member name and show tP in the shared "tw tP"
                         ' column. Flange, K and Cw cells stay blank.
                         arrMainSectProps(0, ic + 2) = H.MainStrutSection.BM.Name : arrMainSectProps(1, ic + 2) = H.MainStrutSection.BM.Section : _

@@ -357,7 +357,7 @@ Partial Public Class Tunnel_Wizard
             For i = iii To iii
                 iLinearLoad.MyL.IsActive(i) = True
             Next
-            iLinearLoad.MyL.Type = MOD_LoadGroupsClass.Load_General_Categories.TRAIN_LOAD
+            iLinearLoad.MyL.Type = Load_General_Categories.TRAIN_LOAD
 
             Tref.InternalLineLoads.Add(iLinearLoad)
         End If

@@ -1234,7 +1234,7 @@ Namespace DEEPEX2014.CalnotoCad
                     End If
 
 
-                    If HydraulicWalers(thisWale.Index).MainSection.Type = TBeamEncap.TBeamType.Channel Then
+                    If HydraulicWalers(thisWale.Index).MainSection.Type = TBeamType.Channel Then
                         IsChannel = True
                     End If
                     nbeams = 1
@@ -1350,7 +1350,7 @@ Namespace DEEPEX2014.CalnotoCad
             Dim cclear As Double
             If thisWale.UseHydraulicWalers Then
                 encapBeam = New encapSteelBeam(HydraulicWalers(thisWale.SectionIndex).MainSection)
-                If HydraulicWalers(thisWale.SectionIndex).MainSection.Type = TBeamEncap.TBeamType.Channel Then
+                If HydraulicWalers(thisWale.SectionIndex).MainSection.Type = TBeamType.Channel Then
                     IsChannel = True
                 End If
                 nbeams = 1

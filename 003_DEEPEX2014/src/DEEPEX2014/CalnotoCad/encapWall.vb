@@ -12,6 +12,16 @@ Namespace DEEPEX2014.CalnotoCad
     ''' collections.
     ''' </summary>
     Friend Class encapWall
+        ''' <summary>Wall.WallType codes, as the wall form sets them.</summary>
+        Friend Enum wallType
+            SoldierPileLagging = 0
+            SheetPile = 1
+            SecantPile = 2
+            TangentPile = 3
+            DiaphragmConcreteWall = 4
+            TremieWall = 5
+            CombinedSheetPile = 8
+        End Enum
         ''' <summary>
         ''' A non-null element switches the wrapper to element mode. Position, top and length then
         ''' come from the element; otherwise they come from the instance.

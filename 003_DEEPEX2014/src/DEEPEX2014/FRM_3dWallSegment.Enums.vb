@@ -1,0 +1,7 @@
+' Enumerations that callers of this type name and no file held; members as the callers use them.
+Namespace DEEPEX2014
+Public Enum _Wall_TYPE_
+    GroudBeam
+    SteelSheets
+End Enum
+End Namespace

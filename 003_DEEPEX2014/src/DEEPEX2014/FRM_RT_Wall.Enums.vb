@@ -1,0 +1,7 @@
+' Enumerations that callers of this type name and no file held; members as the callers use them.
+Namespace DEEPEX2014
+Public Enum RetainingStructureType
+    USER
+    VEGETATEDCONC_BLOCK
+End Enum
+End Namespace

@@ -1,0 +1,6 @@
+' Enumerations that callers of this type name and no file held; members as the callers use them.
+Namespace DEEPEX2014
+Public Enum Geom_Vertex_Shape
+    Arc_Circle
+End Enum
+End Namespace

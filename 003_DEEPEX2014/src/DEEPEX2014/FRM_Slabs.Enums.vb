@@ -1,0 +1,8 @@
+' Enumerations that callers of this type name and no file held; members as the callers use them.
+Namespace DEEPEX2014
+Public Enum PanelType
+    Varata
+    Tscatola
+    Cross
+End Enum
+End Namespace

@@ -1,0 +1,10 @@
+' Enumerations that callers of this type name and no file held; members as the callers use them.
+Namespace DEEPEX2014
+Public Enum TunnelSectionShape
+    GenericShape
+    circularSection
+    boxsection
+    horseshoeSection
+    ovoidSection
+End Enum
+End Namespace

@@ -1,0 +1,8 @@
+' Enumerations that callers of this type name and no file held; members as the callers use them.
+Namespace DEEPEX2014
+Partial Module MOD_Draw2DPlan
+    Public Enum ToeEndType
+        FIXED
+    End Enum
+End Module
+End Namespace

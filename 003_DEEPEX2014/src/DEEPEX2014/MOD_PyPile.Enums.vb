@@ -1,0 +1,10 @@
+' Enumerations that callers of this type name and no file held; members as the callers use them.
+Namespace DEEPEX2014
+Partial Module MOD_PyPile
+    Public Enum SteelShapes
+        I
+        Pipe
+        HS
+    End Enum
+End Module
+End Namespace

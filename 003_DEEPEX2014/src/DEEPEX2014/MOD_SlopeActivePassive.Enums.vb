@@ -1,0 +1,9 @@
+' Enumerations that callers of this type name and no file held; members as the callers use them.
+Namespace DEEPEX2014
+Partial Module MOD_SlopeActivePassive
+    Public Enum DeltaMode
+        FractionOfFR
+        SpecificValue
+    End Enum
+End Module
+End Namespace
