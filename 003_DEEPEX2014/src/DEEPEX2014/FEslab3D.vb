@@ -39,7 +39,7 @@ Public Class FEslab3D
     Public SlabHoles As New List(Of FEslabHole3D)
     Public ImposedDisplacementField As FEimposedDispShell3D
     Public ModifiedGeometry As postConGeom
-    ''' <summary>Points (x, y, z) where the mesh must have a node, e.g. pile heads under a cap.</summary>
+    ''' <summary>Points (x, y, z) where the mesh must have a node, fe.g. pile heads under a cap.</summary>
     Public EmbeddedPoints As New List(Of Double())
     ''' <summary>Per stage: element forces (element, 3 corners x 8) and node displacements (node, 6).</summary>
     Private StageForces As New Dictionary(Of Integer, Double(,))
@@ -173,16 +173,16 @@ Public Class FEslab3D
     Public Sub EnableModifiedGeometry(ByRef geometry As postConGeom)
         ModifiedGeometry = geometry
     End Sub
-    ''' <summary>Moves the shell's nodes onto the true geometry (e.g. a lining onto its cylinder).</summary>
+    ''' <summary>Moves the shell's nodes onto the true geometry (fe.g. a lining onto its cylinder).</summary>
     Public Sub ConstructModifiedGeometry()
         If ModifiedGeometry Is Nothing Then Return
         For Each n In slabNodes
             ModifiedGeometry.ModifyNode(n)
         Next
-        For Each e In slabElements
-            e.xc = (e.N1.x + e.N2.x + e.N3.x) / 3
-            e.yc = (e.N1.y + e.N2.y + e.N3.y) / 3
-            e.zc = (e.N1.z + e.N2.z + e.N3.z) / 3
+        For Each fe In slabElements
+            fe.xc = (fe.N1.x + fe.N2.x + fe.N3.x) / 3
+            fe.yc = (fe.N1.y + fe.N2.y + fe.N3.y) / 3
+            fe.zc = (fe.N1.z + fe.N2.z + fe.N3.z) / 3
         Next
     End Sub
 #End Region
@@ -224,12 +224,13 @@ Public Class FEslab3D
                 Nodes.Add(map(i))
             End If
         Next
+        Dim eid As Integer = EleId
         Dim addEle = Sub(a As FEnode3D, b As FEnode3D, c As FEnode3D)
                          If a Is Nothing OrElse b Is Nothing OrElse c Is Nothing Then Return
                          Dim el As New FElinearTriangle3D(a, b, c)
                          If Not withinperimeter(el.xc, el.yc, el.zc) Then Return
-                         EleId += 1
-                         el.eleId = EleId
+                         eid += 1
+                         el.eleId = eid
                          slabElements.Add(el)
                      End Sub
         For Each t In mesh3D.TriangleLinearElements
@@ -242,6 +243,7 @@ Public Class FEslab3D
             addEle(n6, n5, n3)
             addEle(n4, n5, n6)
         Next
+        EleId = eid
         If EmbeddedInSoil Then ConnectionSoil.CreateInterface(Me, EleId)
         For Each l In arealoads : l.FindSlabElements(slabElements) : Next
         For Each l In lineloads : l.FindSlabNodes(slabNodes) : Next
@@ -261,12 +263,12 @@ Public Class FEslab3D
             n.Active = New Boolean(nstages) {}
             For i = 0 To nstages : n.Active(i) = StageActive(i) : Next
         Next
-        For Each e In slabElements
-            e.Active = New Boolean(nstages) {}
+        For Each fe In slabElements
+            fe.Active = New Boolean(nstages) {}
             For i = 0 To nstages
-                e.Active(i) = StageActive(i)
+                fe.Active(i) = StageActive(i)
                 For Each hl In SlabHoles
-                    If hl.isactive IsNot Nothing AndAlso i <= hl.isactive.GetUpperBound(0) AndAlso hl.isactive(i) AndAlso hl.InPolygon(e.xc, e.yc, e.zc) Then e.Active(i) = False
+                    If hl.isactive IsNot Nothing AndAlso i <= hl.isactive.GetUpperBound(0) AndAlso hl.isactive(i) AndAlso hl.InPolygon(fe.xc, fe.yc, fe.zc) Then fe.Active(i) = False
                 Next
             Next
         Next
@@ -280,11 +282,11 @@ Public Class FEslab3D
     End Function
     Public Sub record(ByRef outputfile As StreamWriter)
         Dim ax As String = " v1 " & dir1(0) & " " & dir1(1) & " " & dir1(2) & " v2 " & dir2(0) & " " & dir2(1) & " " & dir2(2) & " " & rho
-        For Each e In slabElements
+        For Each fe In slabElements
             If IsOrtho() Then
-                outputfile.WriteLine("shellDKGTelasticOrtho " & e.N1.id & " " & e.N2.id & " " & e.N3.id & " " & E & " " & Plate.A1 & " " & Plate.A2 & " " & Plate.A12 & " " & Plate.A13 & " " & Plate.A23 & " " & Plate.v & " " & Plate.v12 & " " & Plate.I1 & " " & Plate.I2 & " " & Plate.I12 & ax)
+                outputfile.WriteLine("shellDKGTelasticOrtho " & fe.N1.id & " " & fe.N2.id & " " & fe.N3.id & " " & E & " " & Plate.A1 & " " & Plate.A2 & " " & Plate.A12 & " " & Plate.A13 & " " & Plate.A23 & " " & Plate.v & " " & Plate.v12 & " " & Plate.I1 & " " & Plate.I2 & " " & Plate.I12 & ax)
             Else
-                outputfile.WriteLine("shellDKGTelastic " & e.N1.id & " " & e.N2.id & " " & e.N3.id & " " & E & " " & v & " " & h & ax)
+                outputfile.WriteLine("shellDKGTelastic " & fe.N1.id & " " & fe.N2.id & " " & fe.N3.id & " " & E & " " & v & " " & h & ax)
             End If
         Next
         If EmbeddedInSoil Then ConnectionSoil.record(outputfile)
@@ -296,11 +298,11 @@ Public Class FEslab3D
     Public Sub recordStage(ByRef outputfile As StreamWriter, ByRef stg As Integer, ByRef disablestruct As Boolean)
         Dim off As Boolean = disablestruct Or Not StageActive(stg)
         If off Then
-            For Each e In slabElements : outputfile.WriteLine("EleDeactivate " & e.eleId) : Next
+            For Each fe In slabElements : outputfile.WriteLine("EleDeactivate " & fe.eleId) : Next
             For Each n In slabNodes : outputfile.WriteLine("NodeDeactivate " & n.id) : Next
         Else
-            For Each e In slabElements
-                If e.Active IsNot Nothing AndAlso stg <= e.Active.GetUpperBound(0) AndAlso Not e.Active(stg) Then outputfile.WriteLine("EleDeactivate " & e.eleId)
+            For Each fe In slabElements
+                If fe.Active IsNot Nothing AndAlso stg <= fe.Active.GetUpperBound(0) AndAlso Not fe.Active(stg) Then outputfile.WriteLine("EleDeactivate " & fe.eleId)
             Next
             If ImposedDisplacementField IsNot Nothing AndAlso ImposedDisplacementField.IsActive(stg) _
                AndAlso ImposedDisplacementField.FactorField IsNot Nothing AndAlso ImposedDisplacementField.FactorField(stg) IsNot Nothing Then
@@ -325,8 +327,8 @@ Public Class FEslab3D
         Next
         Dim secTag As Integer = 1000 + slabElements(0).eleId
         outputfile.WriteLine("section ElasticMembranePlateSection " & secTag & " " & E & " " & v & " " & h & " " & rho)
-        For Each e In slabElements
-            outputfile.WriteLine("element ShellDKGT " & e.eleId & " " & e.N1.id & " " & e.N2.id & " " & e.N3.id & " " & secTag)
+        For Each fe In slabElements
+            outputfile.WriteLine("element ShellDKGT " & fe.eleId & " " & fe.N1.id & " " & fe.N2.id & " " & fe.N3.id & " " & secTag)
         Next
     End Sub
     Public Sub recordLoadsOpensees(ByRef outputfile As StreamWriter, ByRef stg As Integer)
@@ -343,13 +345,13 @@ Public Class FEslab3D
     Public Overloads Sub Import(ByRef stresses(,) As Double, ByRef stg As Integer)
         If slabElements.Count = 0 Then Return
         Dim pts() As Integer = {2, 1, 3}
-        For Each e In slabElements
+        For Each fe In slabElements
             For c = 0 To 2
                 Dim o As Integer = 1 + 8 * pts(c)
-                Dim r As Integer = e.eleId - 1
-                e.S11g(c) = stresses(r, o) : e.S22g(c) = stresses(r, o + 1) : e.S12g(c) = stresses(r, o + 2)
-                e.M11g(c) = stresses(r, o + 3) : e.M22g(c) = stresses(r, o + 4) : e.M12g(c) = stresses(r, o + 5)
-                e.Q1g(c) = stresses(r, o + 6) : e.Q2g(c) = stresses(r, o + 7)
+                Dim r As Integer = fe.eleId - 1
+                fe.S11g(c) = stresses(r, o) : fe.S22g(c) = stresses(r, o + 1) : fe.S12g(c) = stresses(r, o + 2)
+                fe.M11g(c) = stresses(r, o + 3) : fe.M22g(c) = stresses(r, o + 4) : fe.M12g(c) = stresses(r, o + 5)
+                fe.Q1g(c) = stresses(r, o + 6) : fe.Q2g(c) = stresses(r, o + 7)
             Next
         Next
         KeepStage(stg)
@@ -360,7 +362,7 @@ Public Class FEslab3D
         Dim filename As String = ModMain.FEMsolutionsDirectory & "FEM3D/results/OUTstress" & stg + 1 & ".txt"
         If Not File.Exists(filename) Then Return
         Dim byId As New Dictionary(Of Integer, FElinearTriangle3D)
-        For Each e In slabElements : byId(e.eleId) = e : Next
+        For Each fe In slabElements : byId(fe.eleId) = fe : Next
         Dim pts() As Integer = {2, 1, 3}
         Using sr As New StreamReader(filename)
             Dim j As Integer = 0
@@ -370,12 +372,12 @@ Public Class FEslab3D
                 If Not byId.ContainsKey(j) Then Continue While
                 Dim d() As String = line.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
                 If d.Length < 33 Then Continue While
-                Dim e = byId(j)
+                Dim fe = byId(j)
                 For c = 0 To 2
                     Dim o As Integer = 1 + 8 * pts(c)
-                    e.S11g(c) = Val(d(o)) : e.S22g(c) = Val(d(o + 1)) : e.S12g(c) = Val(d(o + 2))
-                    e.M11g(c) = Val(d(o + 3)) : e.M22g(c) = Val(d(o + 4)) : e.M12g(c) = Val(d(o + 5))
-                    e.Q1g(c) = Val(d(o + 6)) : e.Q2g(c) = Val(d(o + 7))
+                    fe.S11g(c) = Val(d(o)) : fe.S22g(c) = Val(d(o + 1)) : fe.S12g(c) = Val(d(o + 2))
+                    fe.M11g(c) = Val(d(o + 3)) : fe.M22g(c) = Val(d(o + 4)) : fe.M12g(c) = Val(d(o + 5))
+                    fe.Q1g(c) = Val(d(o + 6)) : fe.Q2g(c) = Val(d(o + 7))
                 Next
             End While
         End Using
@@ -384,11 +386,11 @@ Public Class FEslab3D
     Private Sub KeepStage(ByVal stg As Integer)
         Dim f(slabElements.Count - 1, 23) As Double
         For i = 0 To slabElements.Count - 1
-            Dim e = slabElements(i)
+            Dim fe = slabElements(i)
             For c = 0 To 2
-                f(i, 8 * c) = e.S11g(c) : f(i, 8 * c + 1) = e.S22g(c) : f(i, 8 * c + 2) = e.S12g(c)
-                f(i, 8 * c + 3) = e.M11g(c) : f(i, 8 * c + 4) = e.M22g(c) : f(i, 8 * c + 5) = e.M12g(c)
-                f(i, 8 * c + 6) = e.Q1g(c) : f(i, 8 * c + 7) = e.Q2g(c)
+                f(i, 8 * c) = fe.S11g(c) : f(i, 8 * c + 1) = fe.S22g(c) : f(i, 8 * c + 2) = fe.S12g(c)
+                f(i, 8 * c + 3) = fe.M11g(c) : f(i, 8 * c + 4) = fe.M22g(c) : f(i, 8 * c + 5) = fe.M12g(c)
+                f(i, 8 * c + 6) = fe.Q1g(c) : f(i, 8 * c + 7) = fe.Q2g(c)
             Next
         Next
         StageForces(stg) = f
@@ -400,9 +402,9 @@ Public Class FEslab3D
         StageDisp(stg) = u
     End Sub
     Public Sub adjustMinMax(ByVal shellResultsCoordinator As shellResultsCoordinator)
-        For Each e In slabElements
+        For Each fe In slabElements
             For c = 0 To 2
-                shellResultsCoordinator.updatestressMinMax(e.S11g(c), e.S22g(c), e.S12g(c), e.M11g(c), e.M22g(c), e.M12g(c), e.Q1g(c), e.Q2g(c))
+                shellResultsCoordinator.updatestressMinMax(fe.S11g(c), fe.S22g(c), fe.S12g(c), fe.M11g(c), fe.M22g(c), fe.M12g(c), fe.Q1g(c), fe.Q2g(c))
             Next
         Next
         For Each n In slabNodes
@@ -416,10 +418,10 @@ Public Class FEslab3D
     Private Function FindElement(ByVal x As Double, ByVal y As Double, ByVal z As Double, ByVal plan As Boolean, ByRef L() As Double) As Integer
         Dim best As Integer = -1, bestScore As Double = Double.MaxValue
         For i = 0 To slabElements.Count - 1
-            Dim e = slabElements(i)
-            Dim a() As Double = {e.N2.x - e.N1.x, e.N2.y - e.N1.y, If(plan, 0, e.N2.z - e.N1.z)}
-            Dim b() As Double = {e.N3.x - e.N1.x, e.N3.y - e.N1.y, If(plan, 0, e.N3.z - e.N1.z)}
-            Dim p() As Double = {x - e.N1.x, y - e.N1.y, If(plan, 0, z - e.N1.z)}
+            Dim fe = slabElements(i)
+            Dim a() As Double = {fe.N2.x - fe.N1.x, fe.N2.y - fe.N1.y, If(plan, 0, fe.N2.z - fe.N1.z)}
+            Dim b() As Double = {fe.N3.x - fe.N1.x, fe.N3.y - fe.N1.y, If(plan, 0, fe.N3.z - fe.N1.z)}
+            Dim p() As Double = {x - fe.N1.x, y - fe.N1.y, If(plan, 0, z - fe.N1.z)}
             Dim aa = a(0) * a(0) + a(1) * a(1) + a(2) * a(2), bb = b(0) * b(0) + b(1) * b(1) + b(2) * b(2), ab = a(0) * b(0) + a(1) * b(1) + a(2) * b(2)
             Dim pa = p(0) * a(0) + p(1) * a(1) + p(2) * a(2), pb = p(0) * b(0) + p(1) * b(1) + p(2) * b(2)
             Dim det = aa * bb - ab * ab
@@ -447,7 +449,7 @@ Public Class FEslab3D
         If i < 0 Then Return 0
         If ResultType = 14 Then Return Math.Sqrt(getslabValue(0, x, y, z, stg, plan) ^ 2 + getslabValue(1, x, y, z, stg, plan) ^ 2)
         If ResultType = 15 Then Return Math.Sqrt(getslabValue(8, x, y, z, stg, plan) ^ 2 + getslabValue(9, x, y, z, stg, plan) ^ 2)
-        Dim e = slabElements(i)
+        Dim fe = slabElements(i)
         Dim r As Double = 0
         For c = 0 To 2
             Dim val As Double
@@ -455,10 +457,10 @@ Public Class FEslab3D
                 If stg >= 0 AndAlso StageForces.ContainsKey(stg) Then
                     val = StageForces(stg)(i, 8 * c + ResultType)
                 Else
-                    val = {e.S11g(c), e.S22g(c), e.S12g(c), e.M11g(c), e.M22g(c), e.M12g(c), e.Q1g(c), e.Q2g(c)}(ResultType)
+                    val = {fe.S11g(c), fe.S22g(c), fe.S12g(c), fe.M11g(c), fe.M22g(c), fe.M12g(c), fe.Q1g(c), fe.Q2g(c)}(ResultType)
                 End If
             ElseIf ResultType <= 13 Then
-                Dim n = {e.N1, e.N2, e.N3}(c)
+                Dim n = {fe.N1, fe.N2, fe.N3}(c)
                 Dim k As Integer = slabNodes.IndexOf(n)
                 If stg >= 0 AndAlso StageDisp.ContainsKey(stg) AndAlso k >= 0 AndAlso k <= StageDisp(stg).GetUpperBound(0) Then
                     val = StageDisp(stg)(k, ResultType - 8)
@@ -583,10 +585,10 @@ Public Class FEslab3D
         Dim ln As Double = Math.Sqrt(nv(0) ^ 2 + nv(1) ^ 2 + nv(2) ^ 2)
         Dim offs() As Double = If(extrudeView And ln > 0, {-h / 2, h / 2}, {0.0})
         For Each o In offs
-            For Each e In slabElements
+            For Each fe In slabElements
                 Dim col As Color = Mycolor
-                If e.Active IsNot Nothing AndAlso stg >= 0 AndAlso stg <= e.Active.GetUpperBound(0) AndAlso Not e.Active(stg) Then col = Color.DarkSlateGray
-                For Each n In {e.N1, e.N2, e.N3}
+                If fe.Active IsNot Nothing AndAlso stg >= 0 AndAlso stg <= fe.Active.GetUpperBound(0) AndAlso Not fe.Active(stg) Then col = Color.DarkSlateGray
+                For Each n In {fe.N1, fe.N2, fe.N3}
                     P.Add({n.x + o * nv(0) / Math.Max(ln, 1.0E-30), n.y + o * nv(1) / Math.Max(ln, 1.0E-30), n.z + o * nv(2) / Math.Max(ln, 1.0E-30)})
                     C.Add(col)
                 Next
@@ -613,30 +615,30 @@ Public Class FEslab3D
     ''' <summary>The mesh coloured by result slabFEMresults at the corners, deformed by deformscale when showdeform.</summary>
     Public Sub updateGraphics_Post(ByRef stg As Integer, ByRef extrudeView As Boolean, ByRef slabFEMresults As Integer, ByRef shellResultsCoordinator As shellResultsCoordinator, ByRef showdeform As Boolean, ByRef deformscale As Double)
         Dim P As New List(Of Double()), C As New List(Of Color)
-        For Each e In slabElements
-            If e.Active IsNot Nothing AndAlso stg >= 0 AndAlso stg <= e.Active.GetUpperBound(0) AndAlso Not e.Active(stg) Then Continue For
-            Dim ns = {e.N1, e.N2, e.N3}
+        For Each fe In slabElements
+            If fe.Active IsNot Nothing AndAlso stg >= 0 AndAlso stg <= fe.Active.GetUpperBound(0) AndAlso Not fe.Active(stg) Then Continue For
+            Dim ns = {fe.N1, fe.N2, fe.N3}
             For c = 0 To 2
                 Dim n = ns(c)
                 Dim f As Double = If(showdeform, deformscale, 0)
                 P.Add({n.x + f * n.ux, n.y + f * n.uy, n.z + f * n.uz})
                 Dim val As Double
                 Select Case slabFEMresults
-                    Case 0 : val = e.S11g(c)
-                    Case 1 : val = e.S22g(c)
-                    Case 2 : val = e.S12g(c)
-                    Case 3 : val = e.M11g(c)
-                    Case 4 : val = e.M22g(c)
-                    Case 5 : val = e.M12g(c)
-                    Case 6 : val = e.Q1g(c)
-                    Case 7 : val = e.Q2g(c)
+                    Case 0 : val = fe.S11g(c)
+                    Case 1 : val = fe.S22g(c)
+                    Case 2 : val = fe.S12g(c)
+                    Case 3 : val = fe.M11g(c)
+                    Case 4 : val = fe.M22g(c)
+                    Case 5 : val = fe.M12g(c)
+                    Case 6 : val = fe.Q1g(c)
+                    Case 7 : val = fe.Q2g(c)
                     Case 8 : val = n.ux
                     Case 9 : val = n.uy
                     Case 10 : val = n.uz
                     Case 11 : val = n.rx
                     Case 12 : val = n.ry
                     Case 13 : val = n.rz
-                    Case 14 : val = Math.Sqrt(e.S11g(c) ^ 2 + e.S22g(c) ^ 2)
+                    Case 14 : val = Math.Sqrt(fe.S11g(c) ^ 2 + fe.S22g(c) ^ 2)
                     Case Else : val = Math.Sqrt(n.ux ^ 2 + n.uy ^ 2)
                 End Select
                 C.Add(shellResultsCoordinator.getColor(val, slabFEMresults))

@@ -52,6 +52,36 @@ Partial Public Class FRM_QuickCalcOptions
         Drive_Pressure_Adaptive = 25
         FHWA_PECK_CLAY = 26
     End Enum
+    ' The option pages by number (An = page n of SECTION_OPTIONS), as the OK handler selects them.
+    Public Enum MenuItem
+        A0 = 0
+        A1 = 1
+        A2 = 2
+        A3 = 3
+        A4 = 4
+        A5 = 5
+        A6 = 6
+        A7 = 7
+        A8 = 8
+        A9 = 9
+        A10 = 10
+        A11 = 11
+        A12 = 12
+        A13 = 13
+        A14 = 14
+        A15 = 15
+        A16 = 16
+        A17 = 17
+        A18 = 18
+        A19 = 19
+        A20 = 20
+        A21 = 21
+        A22 = 22
+        A23 = 23
+        A24 = 24
+        A25 = 25
+        A26 = 26
+    End Enum
     Inherits Form
 
     Private Sub Update_CalcForm(ByVal MyST As MOD_StageClass.Stage, ByVal nDES As Integer, ByVal MyN As Integer)

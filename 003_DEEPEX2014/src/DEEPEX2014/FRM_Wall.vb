@@ -10,6 +10,15 @@ Imports DEEPEX2014.MOD_LibreCalcBridge
 Namespace DEEPEX2014
 Partial Public Class FRM_Wall
     Inherits System.Windows.Forms.Form
+    ' Wall types of the form, the window indices and the copy/section counters (as in FRM_linings).
+    Public WallSectionIndex1 As Integer
+    Private Wtypes1() As MOD_WallTypeClass.WallTypeClass
+    Private InWindex() As Integer
+    Private CopyIndex1 As Integer
+    Private InitialWallSectionCounter As Integer
+    Public InitWallTypeClass As Integer = -1
+    Private Winst As New MOD_WallTemplate.WallInstance
+    Private MultGridIsUpdatingB As Boolean = False
 
 
     Friend WithEvents GroupBox7FB As System.Windows.Forms.GroupBox

@@ -173,7 +173,7 @@ Partial Module MOD_3D_Project
         Public Class Perimeters
 
             Public Shared Function ImportPerimeterFromFile(ByRef fname As String, ByRef P3 As Project3D_Deep, Optional ResetNodes As Boolean = False) As Perimeter3D
-                Dim myPerim As New Perimeter3D
+                Dim myPerim As New Perimeter3D(True)
                 myPerim.Name = "New Perimeter"
                 ' A fixed file number is used. It is closed first so that a handle left open by an
                 ' earlier import that stopped mid-file does not make FileOpen fail.

@@ -22,6 +22,16 @@ Partial Module MOD_ConcreteDetailSection
         HBEAM
         HOLLOWTUBE
         Pipe
+        Angle
+        BUILTUP_I
+        CHANNEL
+        RECTANGULAR_BAR_UP
+        Rect
+        SECTION_PIPE
+        TEE
+        Tube
+        W
+        WSHAPE_U_OPEN
     End Enum
 End Module
 End Namespace

@@ -26,7 +26,7 @@ Public Module MOD_NodeClass
         Public Shared CounterNextTag As Integer = -1
 
         'VALORIZZA IL NUOVO NODO
-        Public Sub New(SetTag As Boolean)
+        Public Sub New(Optional SetTag As Boolean = False)
             ' With SetTag False the TAG stays Nothing and the counter is not advanced.
             If SetTag Then
                 TAG = SetNextTag()

@@ -23,7 +23,7 @@ Partial Module MOD_RCsolver_Calculations
         ACI
         BS
         EC2
-        AS
+        [AS]
         AS3600_2018
         ACI318_2011
     End Enum
