@@ -17,7 +17,7 @@ Public Class DeepCommand
     ''' The status is stored without calling SetStatus, so the linked buttons keep their current
     ''' look until SetStatus runs.
     ''' </summary>
-    Sub New(ByVal name As String, ByVal status As Boolean, ByRef button As Object, ByRef tool As System.Windows.Forms.ToolStripButton)
+    Sub New(ByVal name As String, ByVal status As Boolean, Optional ByRef button As Object = Nothing, Optional ByRef tool As System.Windows.Forms.ToolStripButton = Nothing)
         Me.name = name
         Me.status = status
         Me.button = button

@@ -19,7 +19,7 @@ Public Class FRM_WaleSupport
     Private Sub InitFormLocale()
         MOD_Localization.InitFormLocale(Me)
     End Sub
-    Public Sub New(ByVal n As Integer)
+    Public Sub New(Optional ByVal n As Integer = 0)
         InitializeComponent()
         InitFormLocale()
 

@@ -111,7 +111,7 @@ Partial Public Class FormMainNew
     Dim tempSurfaceLine As New SurfaceLine
     Dim tempStoneColumn As New MOD_StoneColumn.StoneColumn
 
-    Dim DrawDuringAutoSearch As Boolean = False
+    Public DrawDuringAutoSearch As Boolean = False
     Dim UserIsZooming As Boolean = False
 
     Dim coordinatesSelection As Int32 = 0

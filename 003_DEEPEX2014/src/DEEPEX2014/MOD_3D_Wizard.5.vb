@@ -352,7 +352,7 @@ Partial Module MOD_3D_Wizard
             Dim IND1, IND2 As Integer
             IND1 = 0
             IND2 = 0
-            For Each str In P3.Struts3D
+            For Each str As MOD_Struts3D.Strut3DD In P3.Struts3D
                 If str.GENERALTYPE = 1 Then
                     If Math.Round(str.ReturnMyElevation(P3.NODES, P3.WaleSegments, P3.Struts3D), 3) = Math.Round(waleZ, 3) Then
                         ' These are the plan length and lower-end elevation of the raker. Luser =

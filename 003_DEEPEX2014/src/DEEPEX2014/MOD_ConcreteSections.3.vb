@@ -360,7 +360,7 @@ Partial Module MOD_ConcreteSections
         ''' Any Element_Type other than Section_Type_Rectangular gives column defaults, but Type is
         ''' still set to rectangular. Rebars must hold at least one entry before a section is built.
         ''' </summary>
-        Public Sub New(ByRef Element_Type As Integer)
+        Public Sub New(Optional ByRef Element_Type As Integer = Section_Type_Rectangular)
 
             Me.Name = "Concrete Section"
             If Element_Type = ConcreteSection.Section_Type_Rectangular Then

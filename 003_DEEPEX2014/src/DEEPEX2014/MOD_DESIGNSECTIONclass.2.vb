@@ -291,6 +291,14 @@ Partial Module MOD_DesignSectionClass
         End Sub
 
         ''' <summary>
+        ''' Appends one stage after the last stage of this section (the stages of wall 0) and names it MyName, if given.
+        ''' </summary>
+        Public Sub AddStage(ByRef P3 As Project3D_Deep, ByVal MyName As String)
+            AddStage(Staging(0).S, Staging(0).S.Count, Me, P3)
+            If MyName <> "" Then Staging(0).S(Staging(0).S.Count - 1).Name = MyName
+        End Sub
+
+        ''' <summary>
         ''' Returns a new section filled by Copy_DesignSection, and this section is the source.
         ''' </summary>
         Public Function Clone(ByRef P3 As Project3D_Deep) As DesignSection

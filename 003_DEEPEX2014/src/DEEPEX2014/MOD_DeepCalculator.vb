@@ -158,7 +158,7 @@ Partial Module MOD_DeepCalculator
                     tempFS = DS.Staging(0).S(index).FS_STR_Wall
                 End If
 
-                DS.Return_TempUserCode(index, UserSoilCodeIndex1, tempCode:=tempCode)
+                DS.Return_TempUserCode(index, UserSoilCodeIndex1, tempCode)
                 ' Checked after the stage FS, so a design approach that sets UseWallFS overrides
                 ' the stage value. With FS_STR_Wall = 1.5 and F_Wall = 1.3, tempFS ends at 1.3.
                 If tempCode.S(0).UseWallFS = True Then
@@ -195,20 +195,20 @@ Partial Module MOD_DeepCalculator
                     DS.Staging(Windex).S(index),
                     DS,
                     P3.Concrete,
-                    P3.RebarSteel, bFS:=isFS, FS:=tempFS, wc:=DS.GetWallSection(Windex, P3), bRT:=DS.UseRT_Wall(Windex), P3:=P3, Wunbraced:=Wunbraced, Windex)
+                    P3.RebarSteel, isFS, tempFS, DS.GetWallSection(Windex, P3), DS.UseRT_Wall(Windex), P3, Wunbraced, Windex)
 
 
                 ' Shear is checked with the default DS.ConcCodeIndex; the service concrete code
                 ' chosen further down applies only to wall elements.
                 Update_WallCapacity_V(
-                    Wsc:=DS.GetWallSection(Windex, P3),
-                    tempAxial:=tempAxial,
-                    i:=index,
+                    DS.GetWallSection(Windex, P3),
+                    tempAxial,
+                    index,
                     DS:=DS,
                     Windex:=Windex,
-                    isFS:=isFS,
-                    FS:=tempFS,
-                    index:=DS.ConcCodeIndex,
+                    isFS,
+                    tempFS,
+                    DS.ConcCodeIndex,
                     DS.Staging(Windex).Wres.RES,
                     bRT:=DS.UseRT_Wall(Windex),
                     P3:=P3,
@@ -244,7 +244,7 @@ Partial Module MOD_DeepCalculator
                         tempFS = DS.Staging(0).S(index).FS_STR_Wall
                     End If
 
-                    DS.Return_TempUserCode(index, UserSoilCodeIndex1, tempCode:=tempCode)
+                    DS.Return_TempUserCode(index, UserSoilCodeIndex1, tempCode)
                     If tempCode.S(0).UseWallFS = True Then
                         isFS = True
                         tempFS = tempCode.S(0).F_Wall
@@ -272,7 +272,7 @@ Partial Module MOD_DeepCalculator
                         ResetConcLaggingMinMaxRchecks(DS.Staging(i).Wres.ConcreteLaggingMinMaxR)
 
                         If DS.Staging(i).MyWall.WallType = 0 Then
-                            Lagging_Design(DS.Staging(i).Wres, index, DS.Staging(i).S(index), P3.TimberLaggingSections, P3.ConcreteLaggingSections, DS.ProjectInfo, bFS:=isFS, FS:=FS_Drive_Earth, wc:=DS.GetWallSection(i, P3), P3)
+                            Lagging_Design(DS.Staging(i).Wres, index, DS.Staging(i).S(index), P3.TimberLaggingSections, P3.ConcreteLaggingSections, DS.ProjectInfo, isFS, FS_Drive_Earth, DS.GetWallSection(i, P3), P3)
                         End If
                     Next
                 Next
@@ -292,7 +292,7 @@ Partial Module MOD_DeepCalculator
                         tempFS = DS.Staging(0).S(index).FS_STR_Wall
                     End If
 
-                    DS.Return_TempUserCode(index, UserSoilCodeIndex1, tempCode:=tempCode)
+                    DS.Return_TempUserCode(index, UserSoilCodeIndex1, tempCode)
                     If tempCode.S(0).UseWallFS = True Then
                         isFS = True
                         tempFS = tempCode.S(0).F_Wall
@@ -307,7 +307,7 @@ Partial Module MOD_DeepCalculator
                         FS_Drive_Earth = Math.Max(FS_Drive_Earth, tempCode.S(0).F_DriveEarth)
                     End If
 
-                    Vcapacity_PlainPileWall(index, DS.GetWallSection(Windex, P3), DS.ProjectInfo.UnitSystem, ProjectInfo:=DS.ProjectInfo, bFS:=True, FS_STR:=tempFS, WR:=DS.Staging(Windex).Wres.RES, False)
+                    Vcapacity_PlainPileWall(index, DS.GetWallSection(Windex, P3), DS.ProjectInfo.UnitSystem, DS.ProjectInfo, True, tempFS, DS.Staging(Windex).Wres.RES, False)
                 Next
             End If
 
@@ -326,7 +326,7 @@ Partial Module MOD_DeepCalculator
                             ' Only elements attached to this wall are calculated. The per-element
                             ' Try lets the remaining elements run after one fails.
                             If DS.WallElements(option1).WallIndex = Windex Then
-                                DS.WallElements(option1).CalculateCapacity(counter:=option1, UserSoilCodeIndex1, DS, DSindex, ConcreteCodes(iConc), P3.WallSections, P3)
+                                DS.WallElements(option1).CalculateCapacity(option1, UserSoilCodeIndex1, DS, DSindex, ConcreteCodes(iConc), P3.WallSections, P3)
                             End If
                         Catch ex As Exception
                         End Try
@@ -365,11 +365,11 @@ Partial Module MOD_DeepCalculator
 
                     ' tempCode1 is passed ByRef and refilled for each stage, so after the loop it
                     ' holds the last stage's code.
-                    DS.Return_TempUserCode(index, UserSoilCodeIndex1, tempCode:=tempCode1)
+                    DS.Return_TempUserCode(index, UserSoilCodeIndex1, tempCode1)
 
                     ' A failure is swallowed for this stage only, and the later stages are still
                     ' checked.
-                    Update_TunnelDesign(Index:=index, LC:=DS.TunnelInstances, DS.Staging(Windex).MyWall, P3.Borings(DS.BoringIndex), ProjectUnitSystem:=P3.GeneralInfo.UnitSystem, P3.Soils, tempCode1, DS, DSindex, UseCustomLineMode, bBackCalculation:=False, tempEcho:=tempECHO, MySpaceS, P3)
+                    Update_TunnelDesign(index, DS.TunnelInstances, DS.Staging(Windex).MyWall, P3.Borings(DS.BoringIndex), P3.GeneralInfo.UnitSystem, P3.Soils, tempCode1, DS, DSindex, UseCustomLineMode, False, tempECHO, MySpaceS, P3)
                 Catch ex As Exception
                 End Try
             ElseIf DS.Staging(0).S(index).UseMultipleCodes = True Then
@@ -378,9 +378,9 @@ Partial Module MOD_DeepCalculator
                     Update_TXTbox(TXT_UP, Calc_Message)
                     If IsNothing(MyScratch) = False Then MyScratch.WriteMSG("        " & Calc_Message)
 
-                    DS.Return_TempUserCode(index, UserSoilCodeIndex1, tempCode:=tempCode1)
+                    DS.Return_TempUserCode(index, UserSoilCodeIndex1, tempCode1)
 
-                    Update_TunnelDesign(Index:=index, LC:=DS.TunnelInstances, DS.Staging(Windex).MyWall, P3.Borings(DS.BoringIndex), ProjectUnitSystem:=P3.GeneralInfo.UnitSystem, P3.Soils, tempCode1, DS, DSindex, UseCustomLineMode, False, tempECHO, MySpaceS, P3)
+                    Update_TunnelDesign(index, DS.TunnelInstances, DS.Staging(Windex).MyWall, P3.Borings(DS.BoringIndex), P3.GeneralInfo.UnitSystem, P3.Soils, tempCode1, DS, DSindex, UseCustomLineMode, False, tempECHO, MySpaceS, P3)
 
                 Catch ex As Exception
                 End Try
@@ -403,20 +403,20 @@ Partial Module MOD_DeepCalculator
 
                     ' Return_TempUserCode must run before the design call so the support check
                     ' uses this stage's factors.
-                    DS.Return_TempUserCode(index, UserSoilCodeIndex1, tempCode:=tempCode1)
+                    DS.Return_TempUserCode(index, UserSoilCodeIndex1, tempCode1)
 
                     Update_SupportDesign(
-                        Index:=index,
-                        SL:=DS.Supports,
-                        Wall:=DS.Staging(Windex).MyWall,
-                        Borings:=P3.Borings(DS.BoringIndex),
-                        ProjectUnitSystem:=P3.GeneralInfo.UnitSystem,
-                        AllSoils:=P3.Soils,
-                        tempCode:=tempCode1,
+                        index,
+                        DS.Supports,
+                        DS.Staging(Windex).MyWall,
+                        P3.Borings(DS.BoringIndex),
+                        P3.GeneralInfo.UnitSystem,
+                        P3.Soils,
+                        tempCode1,
                         DS:=DS,
-                        iDS:=DSindex,
-                        LineMode:=UseCustomLineMode,
-                        bBackCalculation:=False,
+                        DSindex,
+                        UseCustomLineMode,
+                        False,
                         tempEcho:=tempECHO,
                         MySpaceS:=MySpaceS,
                         P3)
@@ -431,20 +431,20 @@ Partial Module MOD_DeepCalculator
                     Update_TXTbox(TXT_UP, Calc_Message)
                     If IsNothing(MyScratch) = False Then MyScratch.WriteMSG("        " & Calc_Message)
 
-                    DS.Return_TempUserCode(index, UserSoilCodeIndex1, tempCode:=tempCode1)
+                    DS.Return_TempUserCode(index, UserSoilCodeIndex1, tempCode1)
 
                     Update_SupportDesign(
-                        Index:=index,
-                        SL:=DS.Supports,
-                        Wall:=DS.Staging(Windex).MyWall,
-                        Borings:=P3.Borings(DS.BoringIndex),
-                        ProjectUnitSystem:=P3.GeneralInfo.UnitSystem,
-                        AllSoils:=P3.Soils,
-                        tempCode:=tempCode1,
+                        index,
+                        DS.Supports,
+                        DS.Staging(Windex).MyWall,
+                        P3.Borings(DS.BoringIndex),
+                        P3.GeneralInfo.UnitSystem,
+                        P3.Soils,
+                        tempCode1,
                         DS:=DS,
-                        iDS:=DSindex,
-                        LineMode:=UseCustomLineMode,
-                        bBackCalculation:=False, tempEcho:=tempECHO, MySpaceS:=MySpaceS, P3)
+                        DSindex,
+                        UseCustomLineMode,
+                        False, tempECHO, MySpaceS, P3)
                 Catch ex As Exception
 
                 End Try
@@ -471,23 +471,23 @@ Partial Module MOD_DeepCalculator
                     If IsNothing(MyScratch) = False Then MyScratch.WriteMSG("        " & Calc_Message)
 
 
-                    DS.Return_TempUserCode(index, UserSoilCodeIndex1, tempCode:=tempCode1)
+                    DS.Return_TempUserCode(index, UserSoilCodeIndex1, tempCode1)
 
                     ' Laterally loaded pile punching at the wall top or tie level is always turned
                     ' off for this single-support path.
                     UpdateSingleSupportDesign(
-                        supporti:=SP,
-                        index:=index,
-                        Wall:=DS.Staging(Windex).MyWall,
-                        Borings:=P3.Borings(DS.BoringIndex),
-                        ProjectUnitSystem:=P3.GeneralInfo.UnitSystem,
-                        AllSoils:=P3.Soils,
-                        tempCode:=tempCode1,
+                        SP,
+                        index,
+                        DS.Staging(Windex).MyWall,
+                        P3.Borings(DS.BoringIndex),
+                        P3.GeneralInfo.UnitSystem,
+                        P3.Soils,
+                        tempCode1,
                         DS:=DS,
-                        iDS:=DSindex,
-                        LineMode:=UseCustomLineMode,
-                        bBackCalculation:=False,
-                        tempEcho:=tempECHO, MySpaceS:=MySpaceS, P3, bUseLaterallyLoadedPilePunchingAtWallTopOrTieLevelForGroutPile:=False)
+                        DSindex,
+                        UseCustomLineMode,
+                        False,
+                        tempEcho:=tempECHO, MySpaceS:=MySpaceS, P3)
 
                 Catch ex As Exception
 
@@ -500,20 +500,20 @@ Partial Module MOD_DeepCalculator
                     If IsNothing(MyScratch) = False Then MyScratch.WriteMSG("        " & Calc_Message)
 
 
-                    DS.Return_TempUserCode(index, UserSoilCodeIndex1, tempCode:=tempCode1)
+                    DS.Return_TempUserCode(index, UserSoilCodeIndex1, tempCode1)
 
                     UpdateSingleSupportDesign(
-                        supporti:=SP,
-                        index:=index,
-                        Wall:=DS.Staging(Windex).MyWall,
-                        Borings:=P3.Borings(DS.BoringIndex),
-                        ProjectUnitSystem:=P3.GeneralInfo.UnitSystem,
-                        AllSoils:=P3.Soils,
-                        tempCode:=tempCode1,
+                        SP,
+                        index,
+                        DS.Staging(Windex).MyWall,
+                        P3.Borings(DS.BoringIndex),
+                        P3.GeneralInfo.UnitSystem,
+                        P3.Soils,
+                        tempCode1,
                         DS:=DS,
-                        iDS:=DSindex,
-                        LineMode:=UseCustomLineMode,
-                        bBackCalculation:=False, tempEcho:=tempECHO, MySpaceS:=MySpaceS, P3, bUseLaterallyLoadedPilePunchingAtWallTopOrTieLevelForGroutPile:=False)
+                        DSindex,
+                        UseCustomLineMode,
+                        False, tempECHO, MySpaceS, P3)
                 Catch ex As Exception
 
                 End Try

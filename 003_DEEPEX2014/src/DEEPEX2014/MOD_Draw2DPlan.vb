@@ -936,7 +936,7 @@ SkipRv:
     ''' Draws a steel beam in plan from NN1 to NN2. The outline is built along +X from NN1 and then
     ''' rotated onto the NN1→NN2 direction.
     ''' </summary>
-    Public Sub DrawPlan_Beam(ByRef g As Drawing.Graphics, ByRef MyBM As MOD_SteelBeams.SteelBeam, ByVal Xo As Integer, ByVal Yo As Integer, ByRef MyG As MODgraphs.GraphSetting, ByRef SCLP As Double, ByRef SCL As Double, ByRef NN1 As NODE, ByRef NN2 As NODE, ByRef BETA As Double, ByRef C_Off As Double, ByRef AutoC_off As Boolean, ByRef THETA1 As Double, ByRef THETA2 As Double, ByRef GRPD As Drawing2D.GraphicsPath, ByRef MyFillBrush As Drawing.Brush, Optional ResetPath As Boolean = True)
+    Public Sub DrawPlan_Beam(ByRef g As Drawing.Graphics, ByRef MyBM As MOD_SteelBeams.SteelBeam, ByVal Xo As Integer, ByVal Yo As Integer, ByRef MyG As MODgraphs.GraphSetting, ByRef SCLP As Double, ByRef SCL As Double, ByRef NN1 As NODE, ByRef NN2 As NODE, ByRef BETA As Double, Optional ByRef C_Off As Double = 0, Optional ByRef AutoC_off As Boolean = False, Optional ByRef THETA1 As Double = 0, Optional ByRef THETA2 As Double = 0, Optional ByRef GRPD As Drawing2D.GraphicsPath = Nothing, Optional ByRef MyFillBrush As Drawing.Brush = Nothing, Optional ResetPath As Boolean = True)
 
         ' A missing path is created here, because with ResetPath False the beam is appended to
         ' GRPD.

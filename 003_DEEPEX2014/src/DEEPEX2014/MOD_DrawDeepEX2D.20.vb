@@ -4,7 +4,7 @@ Imports DeepEx
 Imports System.Drawing
 Imports System.Math
 Imports MathNet.Numerics.LinearAlgebra
-Imports MathNet.Numerics.LinearAlgebra.Vector
+Imports MathNet.Numerics.LinearAlgebra.Vector(Of Double)
 
 Namespace DEEPEX2014
 Partial Module MOD_DrawDeepEX2D
@@ -48,14 +48,14 @@ Partial Module MOD_DrawDeepEX2D
                 Next i
 
                 ' A negative SCLDraw mirrors the left-side diagram about the wall reference x.
-                Draw_NewSinglePointGraph(g, 0, parr, MyWW.RES.EL, 1, MyG, DrawResultsSettings(50), (-SCLDraw), ReferenceTo:=MyWW.RES.x, ReferenceToX:=Xo, ReferenceToY:=Yo, Show_Min_Max:=Show_MinMax, units:=dUnits, iSerieIndex:=2, RELDATUMDepth:=MyWW.RES.Datum, DrawFillBrush:=DrawResultsSettings(50).MyFillBrush, bLoadSign:=False, MyGS:=MyGS, IDecimalPosition:=iDecPosition, MyFont:=MyFont)
+                Draw_NewSinglePointGraph(g, 0, parr, MyWW.RES.EL, 1, MyG, DrawResultsSettings(50), (-SCLDraw), MyWW.RES.x, Xo, Yo, Show_MinMax, dUnits, 2, DrawResultsSettings(50).MyFillBrush, False, MyGS, iDecPosition, MyFont)
 
                 'Draw right side flow pressures
                 For i = 0 To MyWW.RES.M.GetUpperBound(0)
                     parr(i, 0) = MyWW.uFlowR(i, MyN)
                 Next i
 
-                Draw_NewSinglePointGraph(g, 0, parr, MyWW.RES.EL, 1, MyG, DrawResultsSettings(50), SCLDraw, ReferenceTo:=MyWW.RES.x, ReferenceToX:=Xo, ReferenceToY:=Yo, Show_Min_Max:=Show_MinMax, units:=dUnits, iSerieIndex:=2, RELDATUMDepth:=MyWW.RES.Datum, DrawFillBrush:=DrawResultsSettings(50).MyFillBrush, bLoadSign:=False, MyGS:=MyGS, IDecimalPosition:=iDecPosition, MyFont:=MyFont)
+                Draw_NewSinglePointGraph(g, 0, parr, MyWW.RES.EL, 1, MyG, DrawResultsSettings(50), SCLDraw, MyWW.RES.x, Xo, Yo, Show_MinMax, dUnits, 2, DrawResultsSettings(50).MyFillBrush, False, MyGS, iDecPosition, MyFont)
             End If
 
         End Sub
@@ -185,7 +185,7 @@ Partial Module MOD_DrawDeepEX2D
                     YELarr(ind + 1) = MyWW.RES.EL(i)
                 Next i
 
-                Draw_NewSinglePointGraph(g, 0, Parr, YELarr, 1, MyG, DrawResultsSettings(7), -SCLDraw, ReferenceTo:=MyWW.RES.x, ReferenceToX:=Xo, ReferenceToY:=Yo, Show_Min_Max:=Show_MinMax, units:=dUnits, iSerieIndex:=2, RELDATUMDepth:=MyWW.RES.Datum, DrawFillBrush:=DrawResultsSettings(7).MyFillBrush, bLoadSign:=True, MyGS:=MyGS, IDecimalPosition:=iDecPosition, MyFont:=MyFont)
+                Draw_NewSinglePointGraph(g, 0, Parr, YELarr, 1, MyG, DrawResultsSettings(7), -SCLDraw, MyWW.RES.x, Xo, Yo, Show_MinMax, dUnits, 2, DrawResultsSettings(7).MyFillBrush, True, MyGS, iDecPosition, MyFont)
             End If
         End Sub
         ''' <summary>
@@ -249,7 +249,7 @@ Partial Module MOD_DrawDeepEX2D
                     mP = mP * 2
                 End If
 
-                Draw_NewSinglePointGraph_WithMaxAboveI(g, 0, Parr, YELarr, 1, MyG, DrawResultsSettings(0), SCLDraw, ReferenceTo:=MyWW.RES.x, ReferenceToX:=Xo, ReferenceToY:=Yo, Show_Min_Max:=Show_MinMax, units:=dUnits, iSerieIndex:=2, RELDATUMDepth:=MyWW.RES.Datum, DrawFillBrush:=DrawResultsSettings(0).MyFillBrush, bLoadSign:=True, MyGS:=MyGS, IDecimalPosition:=iDecPosition, MyFont:=MyFont, mP:=mP)
+                Draw_NewSinglePointGraph_WithMaxAboveI(g, 0, Parr, YELarr, 1, MyG, DrawResultsSettings(0), SCLDraw, MyWW.RES.x, Xo, Yo, Show_MinMax, dUnits, 2, DrawResultsSettings(0).MyFillBrush, True, MyGS, iDecPosition, MyFont, mP)
 
                 For i = 0 To MyWW.RES.M.GetUpperBound(0)
                     ind = i * 2
@@ -258,7 +258,7 @@ Partial Module MOD_DrawDeepEX2D
                     Parr(ind, 0) = MyWW.SpRI(i).R(MyN)
                     Parr(ind + 1, 0) = MyWW.SpRJ(i).R(MyN)
                 Next i
-                Draw_NewSinglePointGraph_WithMaxAboveI(g, 0, Parr, YELarr, 1, MyG, DrawResultsSettings(0), SCLDraw, ReferenceTo:=MyWW.RES.x, ReferenceToX:=Xo, ReferenceToY:=Yo, Show_Min_Max:=Show_MinMax, units:=dUnits, iSerieIndex:=2, RELDATUMDepth:=MyWW.RES.Datum, DrawFillBrush:=DrawResultsSettings(0).MyFillBrush, bLoadSign:=True, MyGS:=MyGS, IDecimalPosition:=iDecPosition, MyFont:=MyFont, mP:=mP)
+                Draw_NewSinglePointGraph_WithMaxAboveI(g, 0, Parr, YELarr, 1, MyG, DrawResultsSettings(0), SCLDraw, MyWW.RES.x, Xo, Yo, Show_MinMax, dUnits, 2, DrawResultsSettings(0).MyFillBrush, True, MyGS, iDecPosition, MyFont, mP)
 
             End If
 
@@ -318,7 +318,7 @@ Partial Module MOD_DrawDeepEX2D
                     mP = mP * 2
                 End If
 
-                Draw_NewSinglePointGraph_WithMaxAboveI(g, 0, Parr, YELarr, 1, MyG, DrawResultsSettings(40), SCLDraw, ReferenceTo:=MyWW.RES.x, ReferenceToX:=Xo, ReferenceToY:=Yo, Show_Min_Max:=Show_MinMax, units:=dUnits, iSerieIndex:=2, RELDATUMDepth:=MyWW.RES.Datum, DrawFillBrush:=DrawResultsSettings(0).MyFillBrush, bLoadSign:=True, MyGS:=MyGS, IDecimalPosition:=iDecPosition, MyFont:=MyFont, mP:=mP)
+                Draw_NewSinglePointGraph_WithMaxAboveI(g, 0, Parr, YELarr, 1, MyG, DrawResultsSettings(40), SCLDraw, MyWW.RES.x, Xo, Yo, Show_MinMax, dUnits, 2, DrawResultsSettings(0).MyFillBrush, True, MyGS, iDecPosition, MyFont, mP)
 
                 For i = 0 To MyWW.RES.M.GetUpperBound(0)
                     ind = i * 2
@@ -326,7 +326,7 @@ Partial Module MOD_DrawDeepEX2D
                     Parr(ind + 1, 0) = MyWW.SpRJ(i).Sht(MyN)
                 Next i
 
-                Draw_NewSinglePointGraph_WithMaxAboveI(g, 0, Parr, YELarr, 1, MyG, DrawResultsSettings(40), SCLDraw, ReferenceTo:=MyWW.RES.x, ReferenceToX:=Xo, ReferenceToY:=Yo, Show_Min_Max:=Show_MinMax, units:=dUnits, iSerieIndex:=2, RELDATUMDepth:=MyWW.RES.Datum, DrawFillBrush:=DrawResultsSettings(0).MyFillBrush, bLoadSign:=True, MyGS:=MyGS, IDecimalPosition:=iDecPosition, MyFont:=MyFont, mP:=mP)
+                Draw_NewSinglePointGraph_WithMaxAboveI(g, 0, Parr, YELarr, 1, MyG, DrawResultsSettings(40), SCLDraw, MyWW.RES.x, Xo, Yo, Show_MinMax, dUnits, 2, DrawResultsSettings(0).MyFillBrush, True, MyGS, iDecPosition, MyFont, mP)
             End If
 
         End Sub
@@ -374,7 +374,7 @@ Partial Module MOD_DrawDeepEX2D
 
             ' A negative SCLDraw puts this diagram on the same side as the surcharge diagram,
             ' which is also drawn with -SCLDraw.
-            Draw_NewSinglePointGraph(g, 0, Parr, YELarr, 1, MyG, DrawResultsSettings(23), (-SCLDraw), ReferenceTo:=MyWW.RES.x, ReferenceToX:=Xo, ReferenceToY:=Yo, Show_Min_Max:=Show_MinMax, units:=dUnits, iSerieIndex:=2, RELDATUMDepth:=MyWW.RES.Datum, DrawFillBrush:=DrawResultsSettings(23).MyFillBrush, bLoadSign:=True, MyGS:=MyGS, IDecimalPosition:=iDecPosition, MyFont:=MyFont)
+            Draw_NewSinglePointGraph(g, 0, Parr, YELarr, 1, MyG, DrawResultsSettings(23), (-SCLDraw), MyWW.RES.x, Xo, Yo, Show_MinMax, dUnits, 2, DrawResultsSettings(23).MyFillBrush, True, MyGS, iDecPosition, MyFont)
         End Sub
 
 #End Region

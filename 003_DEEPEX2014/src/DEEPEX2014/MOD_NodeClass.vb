@@ -52,7 +52,7 @@ Public Module MOD_NodeClass
         ''' DetectPath is not copied; without OptCopyTag the clone gets no TAG, because New(False)
         ''' does not draw one.
         ''' </summary>
-        Public Function Clone(OptCopyTag As Boolean) As NODE
+        Public Function Clone(Optional OptCopyTag As Boolean = False) As NODE
             Dim n As New NODE(False)
             n.Name = Me.Name
             n.Index = Me.Index

@@ -910,8 +910,8 @@ Public Module MOD_Slabs
     ''' If no crossing is found, or if the search throws, both moments come back as 0.
     ''' </summary>
     Sub DetermineAllowableMomentsFromEnvelope(ByRef SL As ConcreteSection, ByRef MallowBot As Double,
-                                              ByRef MallowTop As Double, ByRef Paxial As Double,
-                                              ByRef TurnToABS As Boolean)
+                                              ByRef MallowTop As Double, Optional ByRef Paxial As Double = 0,
+                                              Optional ByRef TurnToABS As Boolean = True)
         ' INPUT UNITS WHATEVER ik, SI
         Dim MtopFound As Double, MbotFound As Double
         Dim OKSLAB As Boolean

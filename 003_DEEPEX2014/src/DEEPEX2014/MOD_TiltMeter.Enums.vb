@@ -61,6 +61,28 @@ Partial Module MOD_TiltMeter
         SofoTubes
         ParosVibratingWire
     End Enum
+    ' Channel kinds of the monitoring service's instruments, in SensorChannel's own TYPE numbering.
+    Public Enum SensorChannelTypes
+        Temperature = SensorChannel.TYPE_TEMPERATURE
+        Tilt = SensorChannel.TYPE_TILT_A
+        XAxis = SensorChannel.TYPE_TILT_A
+        YAxis = SensorChannel.TYPE_TILT_B
+        ZAxis = SensorChannel.TYPE_TILT_Z
+        SUMAxis = SensorChannel.TYPE_TILT_NZ
+        JointCrackMeter = SensorChannel.TYPE_CRACKMETER_DX
+        Pressure = SensorChannel.TYPE_PRESSURE_CELL
+        Extension = SensorChannel.TYPE_EXTENSOMETER
+        Strain = SensorChannel.TYPE_STRAIN
+        SettlementMonitoringPoint = SensorChannel.TYPE_DX
+        ONOFF = SensorChannel.TYPE_ON_OFF
+    End Enum
+    ' Unit kinds of an alert (SensorChannelAlert.UNIT_TYPE), by the quantity a graph shows.
+    Public Const UNIT_TYPE_TILT As Integer = SensorChannelAlert.UNIT_ANGLEDEG
+    Public Const UNIT_TYPE_TEMP As Integer = SensorChannelAlert.UNIT_TEMPERATURE
+    Public Const UNIT_TYPE_FORCE As Integer = SensorChannelAlert.UNIT_FORCE
+    Public Const UNIT_TYPE_LENGTH As Integer = SensorChannelAlert.UNIT_LENGTH
+    Public Const UNIT_TYPE_STRESS As Integer = SensorChannelAlert.UNIT_STRESS
+    Public Const UNIT_TYPE_PRESSURE As Integer = SensorChannelAlert.UNIT_STRESS
     Public Enum GeneralType
         Tilt
     End Enum

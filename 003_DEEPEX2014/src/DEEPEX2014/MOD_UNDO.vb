@@ -30,7 +30,7 @@ Module MOD_UNDO
             CurrentLevel = -1
         End Sub
         '____________________
-        Public Sub BackUpProject(ByRef P3 As Project3D_Deep, ByRef ItemChanged As Integer, ByVal ItemSingleIndex As Integer)
+        Public Sub BackUpProject(ByRef P3 As Project3D_Deep, ByRef ItemChanged As Integer, ByVal ItemSingleIndex As Object) 'Object, so that a Nothing argument takes the list form below
             ' While inactive the history is discarded rather than recorded. After reactivation,
             ' undo cannot reach states saved before this point.
             If IsActive = False Then

@@ -199,7 +199,7 @@ Public Module MOD_XmlResults
             T = T & "<x v='= " & MyVAL & " " & ENDnote & "'/></c></row>"
             MyRow.Add(T)
         End Sub
-        Public Sub Add_TwoParameterMinComma(ByRef PARAM As String, ByRef Subscr As String, ByRef PARAM1 As String, ByRef Subscr1 As String, ByRef PARAM2 As String, ByRef Subscr2 As String, ByRef MyVAL As String, ByRef ENDnote As String)
+        Public Sub Add_TwoParameterMinComma(ByRef PARAM As String, Optional ByRef Subscr As String = "", Optional ByRef PARAM1 As String = "", Optional ByRef Subscr1 As String = "", Optional ByRef PARAM2 As String = "", Optional ByRef Subscr2 As String = "", Optional ByRef MyVAL As String = "", Optional ByRef ENDnote As String = "")
             ' "Min(" opens in the second text element and closes in the last one, just before the
             ' result.
             MyRow.Add("<row><c><x v='" & PARAM & "'/><s v='" & Subscr & "'/><x v='= Min(" & PARAM1 & "'/><s v='" & Subscr1 & "'/><x v=', " & PARAM2 & "'/><s v='" & Subscr2 & "'/><x v=')= " & MyVAL & " " & ENDnote & "'/></c></row>")
@@ -310,12 +310,12 @@ Public Module MOD_XmlResults
             ' The whole text goes into a single x element, with no subscript or result.
             MyRow.Add("<row><c><x v='" & S & "'/></c></row>")
         End Sub
-        Public Sub Add_SimpleEqual(ByRef PARAM As String, ByRef Subscr As String, ByRef MyVAL As String, ByRef ENDnote As String)
+        Public Sub Add_SimpleEqual(ByRef PARAM As String, Optional ByRef Subscr As String = "", Optional ByRef MyVAL As String = "", Optional ByRef ENDnote As String = "")
             ' MyVAL and ENDnote are always joined by a space, so an empty ENDnote leaves a
             ' trailing space in the result text.
             MyRow.Add("<row><c><x v='" & PARAM & "'/><s v='" & Subscr & "'/><x v='= " & MyVAL & " " & ENDnote & "'/></c></row>")
         End Sub
-        Public Sub Add_TwoParameterMultiply(ByRef PARAM As String, ByRef Subscr As String, ByRef PARAM1 As String, ByRef Subscr1 As String, ByRef PARAM2 As String, ByRef Subscr2 As String, ByRef MyVAL As String, ByRef ENDnote As String)
+        Public Sub Add_TwoParameterMultiply(ByRef PARAM As String, Optional ByRef Subscr As String = "", Optional ByRef PARAM1 As String = "", Optional ByRef Subscr1 As String = "", Optional ByRef PARAM2 As String = "", Optional ByRef Subscr2 As String = "", Optional ByRef MyVAL As String = "", Optional ByRef ENDnote As String = "")
             MyRow.Add("<row><c><x v='" & PARAM & "'/><s v='" & Subscr & "'/><x v='= " & PARAM1 & "'/><s v='" & Subscr1 & "'/><x v='* " & PARAM2 & "'/><s v='" & Subscr2 & "'/><x v='= " & MyVAL & " " & ENDnote & "'/></c></row>")
         End Sub
         Public Sub Add_TwoParameterMultiply(ByRef PARAM As String, ByRef Subscr As String, ByRef PARAM1 As String, ByRef Subscr1 As String, ByRef PARAM2 As String, ByRef Subscr2 As String, ByRef MyVAL As String, ByRef ENDnote As String, ByRef VAL1 As String, ByRef VAL2 As String)
@@ -407,7 +407,7 @@ Public Module MOD_XmlResults
             H = H & "<x v='= " & MyVAL & " " & ENDnote & "'/></c></row>"
             MyRow.Add(H)
         End Sub
-        Public Sub Add_ThreeParameterMerge(ByRef PARAM As String, ByRef Subscr As String, ByRef PARAM1 As String, ByRef Subscr1 As String, ByRef exp1 As String, ByRef sign2 As String, ByRef PARENTHESES2 As String, ByRef PARAM2 As String, ByRef Subscr2 As String, ByRef exp2 As String, ByRef sign3 As String, ByRef PARAM3 As String, ByRef Subscr3 As String, ByRef exp3 As String, ByRef PARENTHESES3 As String, ByRef MyVAL As String, ByRef ENDnote As String)
+        Public Sub Add_ThreeParameterMerge(ByRef PARAM As String, Optional ByRef Subscr As String = "", Optional ByRef PARAM1 As String = "", Optional ByRef Subscr1 As String = "", Optional ByRef exp1 As String = "", Optional ByRef sign2 As String = "", Optional ByRef PARENTHESES2 As String = "", Optional ByRef PARAM2 As String = "", Optional ByRef Subscr2 As String = "", Optional ByRef exp2 As String = "", Optional ByRef sign3 As String = "", Optional ByRef PARAM3 As String = "", Optional ByRef Subscr3 As String = "", Optional ByRef exp3 As String = "", Optional ByRef PARENTHESES3 As String = "", Optional ByRef MyVAL As String = "", Optional ByRef ENDnote As String = "")
             Dim H As String = "<row><c><x v='" & PARAM & "'/><s v='" & Subscr & "'/>"
             H = H & "<x v='= " & PARAM1 & "'/>"
             If Subscr1 <> "" Then H = H & "<s v='" & Subscr1 & "'/>"
@@ -522,7 +522,7 @@ Public Module MOD_XmlResults
         Public Sub Add_TwoParameterComma(ByRef PARAM As String, ByRef Subscr As String, ByRef PARAM1 As String, ByRef Subscr1 As String, ByRef PARAM2 As String, ByRef Subscr2 As String, ByRef MyVAL As String, ByRef ENDnote As String)
             MyRow.Add("<row><c><x v='" & PARAM & "'/><s v='" & Subscr & "'/><x v='= " & PARAM1 & "'/><s v='" & Subscr1 & "'/><x v=', " & PARAM2 & "'/><s v='" & Subscr2 & "'/><x v=')= " & MyVAL & " " & ENDnote & "'/></c></row>")
         End Sub
-        Public Sub Add_TwoParameterMaxComma(ByRef PARAM As String, ByRef Subscr As String, ByRef PARAM1 As String, ByRef Subscr1 As String, ByRef PARAM2 As String, ByRef Subscr2 As String, ByRef MyVAL As String, ByRef ENDnote As String)
+        Public Sub Add_TwoParameterMaxComma(ByRef PARAM As String, Optional ByRef Subscr As String = "", Optional ByRef PARAM1 As String = "", Optional ByRef Subscr1 As String = "", Optional ByRef PARAM2 As String = "", Optional ByRef Subscr2 As String = "", Optional ByRef MyVAL As String = "", Optional ByRef ENDnote As String = "")
             MyRow.Add("<row><c><x v='" & PARAM & "'/><s v='" & Subscr & "'/><x v='= Max(" & PARAM1 & "'/><s v='" & Subscr1 & "'/><x v=', " & PARAM2 & "'/><s v='" & Subscr2 & "'/><x v=')= " & MyVAL & " " & ENDnote & "'/></c></row>")
         End Sub
         Public Sub Add_TwoParameterMultiplyLastParenthesesPower(ByRef PARAM As String, ByRef Subscr As String, ByRef PARAM1 As String, ByRef Subscr1 As String, ByRef PARAM2 As String, ByRef Subscr2 As String, ByRef PARAM3 As String, ByRef Subscr3 As String, ByRef PARAM4 As String, ByRef Subscr4 As String, ByRef EXP4 As String, ByRef MyVAL As String, ByRef ENDnote As String)
@@ -588,7 +588,7 @@ Public Module MOD_XmlResults
             H = H & "<x v='= " & MyVAL & " " & ENDnote & "'/></c></row>"
             MyRow.Add(H)
         End Sub
-        Public Sub Add_TwoParameterSubtract(ByRef PARAM As String, ByRef Subscr As String, ByRef PARAM1 As String, ByRef Subscr1 As String, ByRef PARAM2 As String, ByRef Subscr2 As String, ByRef MyVAL As String, ByRef ENDnote As String)
+        Public Sub Add_TwoParameterSubtract(ByRef PARAM As String, Optional ByRef Subscr As String = "", Optional ByRef PARAM1 As String = "", Optional ByRef Subscr1 As String = "", Optional ByRef PARAM2 As String = "", Optional ByRef Subscr2 As String = "", Optional ByRef MyVAL As String = "", Optional ByRef ENDnote As String = "")
             MyRow.Add("<row><c><x v='" & PARAM & "'/><s v='" & Subscr & "'/><x v='= " & PARAM1 & "'/><s v='" & Subscr1 & "'/><x v='- " & PARAM2 & "'/><s v='" & Subscr2 & "'/><x v='= " & MyVAL & " " & ENDnote & "'/></c></row>")
         End Sub
         Public Sub Add_OneParameterMinusThreeSubtractExtended(ByRef PARAM As String, ByRef Subscr As String, ByRef PARAM1 As String, ByRef Subscr1 As String, ByRef PARAM2 As String, ByRef Subscr2 As String, ByRef PARAM3 As String, ByRef Subscr3 As String, ByRef PARAM4 As String, ByRef Subscr4 As String, ByRef VAL1 As Double, ByRef VAL2 As Double, ByRef VAL3 As Double, ByRef VAL4 As Double, ByRef MyVAL As String, ByRef ENDnote As String)
@@ -610,14 +610,14 @@ Public Module MOD_XmlResults
             H = H & "<x v='= " & MyVAL & " " & ENDnote & "'/></c></row>"
             MyRow.Add(H)
         End Sub
-        Public Sub Add_TwoParameterFraction(ByRef PARAM As String, ByRef Subscr As String, ByRef PARAM1 As String, ByRef Subscr1 As String, ByRef PARAM2 As String, ByRef Subscr2 As String, ByRef MyVAL As String, ByRef ENDnote As String)
+        Public Sub Add_TwoParameterFraction(ByRef PARAM As String, Optional ByRef Subscr As String = "", Optional ByRef PARAM1 As String = "", Optional ByRef Subscr1 As String = "", Optional ByRef PARAM2 As String = "", Optional ByRef Subscr2 As String = "", Optional ByRef MyVAL As String = "", Optional ByRef ENDnote As String = "")
 
             MyRow.Add("<row><c><x v='" & PARAM & "'/><s v='" & Subscr & "'/><x v='='/></c>" &
                        "<f v='0'><n><x v='" & PARAM1 & "'/><s v='" & Subscr1 & "'/></n><d><x v='" & PARAM2 & "'/><s v='" & Subscr2 & "'/></d></f>" &
                        "<c><x v='= " & MyVAL & " " & ENDnote & "'/></c></row>")
 
         End Sub
-        Public Sub Add_TwoParameterFractionExtended(ByRef PARAM As String, ByRef Subscr As String, ByRef NUM1 As String, ByRef SubNum1 As String, ByRef exp1 As String, ByRef DENUM2 As String, ByRef SubDENUM2 As String, ByRef exp2 As String, ByRef MyVAL As String, ByRef ENDnote As String)
+        Public Sub Add_TwoParameterFractionExtended(ByRef PARAM As String, Optional ByRef Subscr As String = "", Optional ByRef NUM1 As String = "", Optional ByRef SubNum1 As String = "", Optional ByRef exp1 As String = "", Optional ByRef DENUM2 As String = "", Optional ByRef SubDENUM2 As String = "", Optional ByRef exp2 As String = "", Optional ByRef MyVAL As String = "", Optional ByRef ENDnote As String = "")
 
             Dim H As String = "<row><c><x v='" & PARAM & "'/>"
             If Subscr <> "" Then H = H & "<s v='" & Subscr & "'/>"
@@ -635,7 +635,7 @@ Public Module MOD_XmlResults
             MyRow.Add(H)
         End Sub
 
-        Public Sub Add_TwoParameterFractionExtended(ByRef PARAM As String, ByRef Subscr As String, ByRef NUM1 As String, ByRef SubNum1 As String, ByRef exp1 As String, ByRef DENUM2 As String, ByRef SubDENUM2 As String, ByRef exp2 As String, ByRef MyVAL As String, ByRef ENDnote As String, ByRef NUM1val As Double, ByRef EXP1val As Double, ByRef EXP2val As Double, ByRef DENval As Double)
+        Public Sub Add_TwoParameterFractionExtended(ByRef PARAM As String, Optional ByRef Subscr As String = "", Optional ByRef NUM1 As String = "", Optional ByRef SubNum1 As String = "", Optional ByRef exp1 As String = "", Optional ByRef DENUM2 As String = "", Optional ByRef SubDENUM2 As String = "", Optional ByRef exp2 As String = "", Optional ByRef MyVAL As String = "", Optional ByRef ENDnote As String = "", Optional ByRef NUM1val As Double = 0, Optional ByRef EXP1val As Double = 0, Optional ByRef EXP2val As Double = 0, Optional ByRef DENval As Double = 0)
 
             Dim H As String = "<row><c><x v='" & PARAM & "'/>"
             If Subscr <> "" Then H = H & "<s v='" & Subscr & "'/>"
@@ -853,7 +853,7 @@ Public Module MOD_XmlResults
             H = H & "<c><x v='= " & MyVAL & " " & ENDnote & "'/></c></row>"
             MyRow.Add(H)
         End Sub
-        Public Sub Add_FractionTwoByOne(ByRef PARAM As String, ByRef Subscr As String, ByRef NUM1 As String, ByRef SubNum1 As String, ByRef exp1 As String, ByRef NUM2 As String, ByRef SubNUM2 As String, ByRef exp2 As String, ByRef DENUM3 As String, ByRef SubDENUM3 As String, ByRef exp3 As String, ByRef MyVAL As String, ByRef ENDnote As String)
+        Public Sub Add_FractionTwoByOne(ByRef PARAM As String, Optional ByRef Subscr As String = "", Optional ByRef NUM1 As String = "", Optional ByRef SubNum1 As String = "", Optional ByRef exp1 As String = "", Optional ByRef NUM2 As String = "", Optional ByRef SubNUM2 As String = "", Optional ByRef exp2 As String = "", Optional ByRef DENUM3 As String = "", Optional ByRef SubDENUM3 As String = "", Optional ByRef exp3 As String = "", Optional ByRef MyVAL As String = "", Optional ByRef ENDnote As String = "")
 
             Dim H As String = "<row><c><x v='" & PARAM & "'/>"
             If Subscr <> "" Then H = H & "<s v='" & Subscr & "'/>"
@@ -1060,7 +1060,7 @@ Public Module MOD_XmlResults
             Return H
         End Function
 
-        Public Sub Add_FractionSimple(ByRef PARAM As String, ByRef Subscr As String, ByRef NUM As String, ByRef SubNum As String, ByRef DENUM As String, ByRef SubDENUM As String, ByRef MyVAL As String, ByRef ENDnote As String)
+        Public Sub Add_FractionSimple(ByRef PARAM As String, Optional ByRef Subscr As String = "", Optional ByRef NUM As String = "", Optional ByRef SubNum As String = "", Optional ByRef DENUM As String = "", Optional ByRef SubDENUM As String = "", Optional ByRef MyVAL As String = "", Optional ByRef ENDnote As String = "")
             ' Shortcut with no signs, no exponents and no outer power. It adds the same row as the
             ' full overload called with those arguments empty.
             Add_FractionSimple(PARAM, Subscr, "", NUM, SubNum, "", "", DENUM, SubDENUM, "", "", MyVAL, ENDnote)

@@ -1,7 +1,7 @@
 Imports ZedGraph
 Imports correlationControl
 Imports MODgraphs
-Imports MathNet.Numerics.LinearAlgebra.Matrix
+Imports MathNet.Numerics.LinearAlgebra.Matrix(Of Double)
 Imports MODprojectInfo
 Namespace DEEPEX2014
 Module ModResultDiagram_new

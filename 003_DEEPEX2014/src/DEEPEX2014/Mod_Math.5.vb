@@ -252,7 +252,7 @@ Partial Module Mod_Math
                 Dim NewP As New Dpoint
                 NewP.X = TXF(CPT).X + XOFF
                 NewP.Y = TXF(CPT).Y + YOFF
-                Offset_Path_DPoint(CPT) = NewP
+                Offset_Path_DPoint.Item(CPT) = NewP
             Next
 
             If OpenPathB Then
@@ -267,7 +267,7 @@ Partial Module Mod_Math
                 Dim StartPt As New Dpoint
                 StartPt.X = TXF(0).X + XOFF
                 StartPt.Y = TXF(0).Y + YOFF
-                Offset_Path_DPoint(0) = StartPt
+                Offset_Path_DPoint.Item(0) = StartPt
 
                 ' End point
                 Try
@@ -280,7 +280,7 @@ Partial Module Mod_Math
                 Dim EndPt As New Dpoint
                 EndPt.X = TXF(NPT).X + XOFF
                 EndPt.Y = TXF(NPT).Y + YOFF
-                Offset_Path_DPoint(NPT) = EndPt
+                Offset_Path_DPoint.Item(NPT) = EndPt
             Else
                 CPT = NPT
                 Try
@@ -308,7 +308,7 @@ Partial Module Mod_Math
                 Dim LastPt As New Dpoint
                 LastPt.X = TXF(CPT).X + XOFF
                 LastPt.Y = TXF(CPT).Y + YOFF
-                Offset_Path_DPoint(CPT) = LastPt
+                Offset_Path_DPoint.Item(CPT) = LastPt
 
                 ' Close the ring: handle first node
                 CPT = 0
@@ -336,7 +336,7 @@ Partial Module Mod_Math
                 Dim FirstPt As New Dpoint
                 FirstPt.X = TXF(0).X + XOFF
                 FirstPt.Y = TXF(0).Y + YOFF
-                Offset_Path_DPoint(0) = FirstPt
+                Offset_Path_DPoint.Item(0) = FirstPt
             End If
         Else
             ' 2-point edge case
@@ -351,9 +351,9 @@ Partial Module Mod_Math
                 XOFF = OFF * Cos(alfa + PI / 2)
                 YOFF = OFF * Sin(alfa + PI / 2)
                 Dim P0 As New Dpoint : P0.X = TXF(0).X + XOFF : P0.Y = TXF(0).Y + YOFF
-                Offset_Path_DPoint(0) = P0
+                Offset_Path_DPoint.Item(0) = P0
                 Dim P1 As New Dpoint : P1.X = TXF(1).X + XOFF : P1.Y = TXF(1).Y + YOFF
-                Offset_Path_DPoint(1) = P1
+                Offset_Path_DPoint.Item(1) = P1
             End If
         End If
 
@@ -361,8 +361,8 @@ Partial Module Mod_Math
         If CloseFlag Then
             ' The closing point is a separate copy of item 0, not the same entry added twice.
             Dim CP As New Dpoint
-            CP.X = Offset_Path_DPoint(0).X
-            CP.Y = Offset_Path_DPoint(0).Y
+            CP.X = Offset_Path_DPoint.Item(0).X
+            CP.Y = Offset_Path_DPoint.Item(0).Y
             Offset_Path_DPoint.Add(CP)
         End If
 

@@ -46,7 +46,7 @@ Namespace DEEPEX2014
                             ' fy comes from the wale's steel material rather than from the beam
                             ' record.
                             st(9, n + 2) = Math.Round(MyW.BM.Ixx, 0).ToString : st(10, n + 2) = Math.Round(MyW.BM.Sxx, 1).ToString : st(11, n + 2) = Math.Round(MyW.BM.rX, 2).ToString : st(12, n + 2) = Math.Round(MyW.BM.Iyy, 0).ToString : st(13, n + 2) = Math.Round(MyW.BM.Syy, 1).ToString : st(14, n + 2) = Math.Round(MyW.BM.rY, 2).ToString : st(15, n + 2) = Math.Round(MyW.BM.rT, 2).ToString : st(16, n + 2) = Math.Round(MyW.BM.Cw, 1).ToString : st(17, n + 2) = CStr(Math.Round(Project3D.Steel(MyW.SteelMatIndex).Ft(0), 1))
-                            XRB.addTable(, w, st, , SECTION_TEXT_FONT, 2)
+                            XRB.addTable(0, w, st, BorderSide.All, SECTION_TEXT_FONT, 2)
                         Case 1 'slab
                             Dim headerLine1 As XRLabel = XRB.addLine(SECTION_TITLE_LEFT, 600, ReportContent.getBlock("Slabs", "title"), Reports.SubReport.SECTION_TITLE_FONT)
                             headerLine1.Borders = BorderSide.Bottom : headerLine1.BorderWidth = 2 : XRB.addSpace(4) : XRB.addLines(, ReportContent.getBlock("Slabs", "text"), Reports.SubReport.SECTION_TEXT_FONT)
@@ -66,7 +66,7 @@ Namespace DEEPEX2014
                             If MyW.SL.Rv.Name <> "" Then st(9, n + 2) = MyW.SL.Rv.Name Else st(9, n + 2) = lstr(3206)
                             st(10, n + 2) = Math.Round(MyW.SL.Sh, 1).ToString
                             st(11, n + 2) = Math.Round(MyW.SL.Sv, 1).ToString
-                            XRB.addTable(, w, st, , SECTION_TEXT_FONT, 2)
+                            XRB.addTable(0, w, st, BorderSide.All, SECTION_TEXT_FONT, 2)
                             XRB.addLines(, ReportContent.getBlock("Slabs", "legend"), Reports.SubReport.SECTION_TEXT_FONT)
                     End Select
                     Dim Pen As New Pen(Color.Black, 1)

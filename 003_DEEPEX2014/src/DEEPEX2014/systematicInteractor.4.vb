@@ -115,15 +115,15 @@ Partial Class systematicInteractor
                             x3 = sup.X - sup.Lfree * Math.Cos(sup.Angle / 360 * 2 * Math.PI)
                             y3 = sup.Z - sup.Lfree * Math.Sin(sup.Angle / 360 * 2 * Math.PI)
                             Supports.Add(New FEstrutMoment(x1, sup.Z, x3, y3, 1, EA, EI, sup.WallIndex, sup.WallIndexEnd, TolGeo, a1, 0, 0, sup.IsPrestressed, sup.Prestress, sup.S, sup.AllowTension))
-                            ' The refinement argument is omitted, so the method's default applies
-                            ' instead of the 5 used for struts between walls.
-                            Supports(Supports.Count - 1).createMeshRefinement(, walls, gravitywalls)
+                            ' These support types do not read the refinement count; 5 is passed as
+                            ' for struts between walls.
+                            Supports(Supports.Count - 1).createMeshRefinement(5, walls, gravitywalls)
                             Supports(Supports.Count - 1).CheckForNodesAboveSoil(walls, gravitywalls, Topography)
                         ElseIf sup.WallIndex = -1 And sup.WallIndexEnd > -1 Then
 
 
                             Supports.Add(New FEstrutMoment(sup.X, sup.Z, x2, sup.Z, 1, EA, EI, sup.WallIndex, sup.WallIndexEnd, TolGeo, a1, 0, 0, sup.IsPrestressed, sup.Prestress, sup.S, sup.AllowTension))
-                            Supports(Supports.Count - 1).createMeshRefinement(, walls, gravitywalls)
+                            Supports(Supports.Count - 1).createMeshRefinement(5, walls, gravitywalls)
                             Supports(Supports.Count - 1).CheckForNodesAboveSoil(walls, gravitywalls, Topography)
                         Else
                             Supports.Add(New FE_Support)
@@ -138,7 +138,7 @@ Partial Class systematicInteractor
 
 
                             Supports.Add(New FEstrut(x1, sup.Z, x2, sup.Z, EA, 1, sup.WallIndex, sup.WallIndexEnd, TolGeo, sup.IsPrestressed, sup.Prestress, sup.S, sup.AllowTension, sup.IsConnectedToHeelBlock, sup.HeelBlockConnectionIndex))
-                            Supports(Supports.Count - 1).createMeshRefinement(, walls, gravitywalls)
+                            Supports(Supports.Count - 1).createMeshRefinement(5, walls, gravitywalls)
                             Supports(Supports.Count - 1).CheckForNodesAboveSoil(walls, gravitywalls, Topography)
 
                         ElseIf sup.WallIndex > -1 And sup.WallIndexEnd = -1 Then
@@ -148,13 +148,13 @@ Partial Class systematicInteractor
                             x3 = sup.X - sup.Lfree * Math.Cos(sup.Angle / 360 * 2 * Math.PI)
                             y3 = sup.Z - sup.Lfree * Math.Sin(sup.Angle / 360 * 2 * Math.PI)
                             Supports.Add(New FEstrut(x1, sup.Z, x3, y3, EA, 1, sup.WallIndex, sup.WallIndexEnd, TolGeo, sup.IsPrestressed, sup.Prestress, sup.S, sup.AllowTension, sup.IsConnectedToHeelBlock, sup.HeelBlockConnectionIndex))
-                            Supports(Supports.Count - 1).createMeshRefinement(, walls, gravitywalls)
+                            Supports(Supports.Count - 1).createMeshRefinement(5, walls, gravitywalls)
                             Supports(Supports.Count - 1).CheckForNodesAboveSoil(walls, gravitywalls, Topography)
                         ElseIf sup.WallIndex = -1 And sup.WallIndexEnd > -1 Then
 
 
                             Supports.Add(New FEstrut(sup.X, sup.Z, x2, sup.Z, EA, 1, sup.WallIndex, sup.WallIndexEnd, TolGeo, sup.IsPrestressed, sup.Prestress, sup.S, sup.AllowTension, sup.IsConnectedToHeelBlock, sup.HeelBlockConnectionIndex))
-                            Supports(Supports.Count - 1).createMeshRefinement(, walls, gravitywalls)
+                            Supports(Supports.Count - 1).createMeshRefinement(5, walls, gravitywalls)
                             Supports(Supports.Count - 1).CheckForNodesAboveSoil(walls, gravitywalls, Topography)
                         Else
                             Supports.Add(New FE_Support)
@@ -176,7 +176,7 @@ Partial Class systematicInteractor
                             Else
                                 Supports.Add(New FEslab(x1, sup.Z, x2, sup.Z, 1, EA, EI, sup.WallIndex, sup.WallIndexEnd, TolGeo, sup.wL, Vperimeter, sup.MomentEffective, sup.ReleaseSlabVerticalEnds, sup.ReleaseEndReaction))
                             End If
-                            Supports(Supports.Count - 1).createMeshRefinement(, walls, gravitywalls)
+                            Supports(Supports.Count - 1).createMeshRefinement(5, walls, gravitywalls)
                             Supports(Supports.Count - 1).CheckForNodesAboveSoil(walls, gravitywalls, Topography)
                         ElseIf sup.WallIndex > -1 And sup.WallIndexEnd = -1 Then
 
@@ -190,7 +190,7 @@ Partial Class systematicInteractor
                             Else
                                 Supports.Add(New FEslab(x1, sup.Z, x3, sup.Z, 1, EA, EI, sup.WallIndex, sup.WallIndexEnd, TolGeo, sup.wL, Vperimeter, sup.MomentEffective, sup.ReleaseSlabVerticalEnds, sup.ReleaseEndReaction))
                             End If
-                            Supports(Supports.Count - 1).createMeshRefinement(, walls, gravitywalls)
+                            Supports(Supports.Count - 1).createMeshRefinement(5, walls, gravitywalls)
                             Supports(Supports.Count - 1).CheckForNodesAboveSoil(walls, gravitywalls, Topography)
 
                         ElseIf sup.WallIndex = -1 And sup.WallIndexEnd > -1 Then
@@ -200,7 +200,7 @@ Partial Class systematicInteractor
                             Else
                                 Supports.Add(New FEslab(sup.X, sup.Z, x2, sup.Z, 1, EA, EI, sup.WallIndex, sup.WallIndexEnd, TolGeo, sup.wL, Vperimeter, sup.MomentEffective, sup.ReleaseSlabVerticalEnds, sup.ReleaseEndReaction))
                             End If
-                            Supports(Supports.Count - 1).createMeshRefinement(, walls, gravitywalls)
+                            Supports(Supports.Count - 1).createMeshRefinement(5, walls, gravitywalls)
                             Supports(Supports.Count - 1).CheckForNodesAboveSoil(walls, gravitywalls, Topography)
                         Else
                             Supports.Add(New FE_Support)
@@ -211,7 +211,7 @@ Partial Class systematicInteractor
                             ' 0..15 for Math.Round. A fixed spring of 10,000,000 acts along the
                             ' support angle, with no rotational or vertical stiffness.
                             Supports.Add(New FEspring(Math.Round(x1, TolGeo), Math.Round(sup.Z, TolGeo), sup.WallIndex, 10000000, 0, 0, sup.Angle))
-                            Supports(Supports.Count - 1).createMeshRefinement(, walls, gravitywalls)
+                            Supports(Supports.Count - 1).createMeshRefinement(5, walls, gravitywalls)
                             Supports(Supports.Count - 1).CheckForNodesAboveSoil(walls, gravitywalls, Topography)
                         Else
                             Supports.Add(New FE_Support)
@@ -226,7 +226,7 @@ Partial Class systematicInteractor
                             ' absolute values, so both stay non-negative whatever the angle. For
                             ' example, kT 1000 at 30° gives 866 and 500.
                             Supports.Add(New FEspring(Math.Round(x1, TolGeo), Math.Round(sup.Z, TolGeo), sup.WallIndex, kT * Math.Abs(Math.Cos(MOD_Math.RAD(sup.Angle))), sup.kROT, kT * Math.Abs(Math.Sin(MOD_Math.RAD(sup.Angle))), sup.Angle))
-                            Supports(Supports.Count - 1).createMeshRefinement(, walls, gravitywalls)
+                            Supports(Supports.Count - 1).createMeshRefinement(5, walls, gravitywalls)
                             Supports(Supports.Count - 1).CheckForNodesAboveSoil(walls, gravitywalls, Topography)
                         Else
                             Supports.Add(New FE_Support)
@@ -238,7 +238,7 @@ Partial Class systematicInteractor
                             ' A wale is modelled only as a lateral spring of its equivalent
                             ' stiffness.
                             Supports.Add(New FEspring(Math.Round(x1, TolGeo), Math.Round(sup.Z, TolGeo), sup.WallIndex, kT, 0, 0, sup.Angle))
-                            Supports(Supports.Count - 1).createMeshRefinement(, walls, gravitywalls)
+                            Supports(Supports.Count - 1).createMeshRefinement(5, walls, gravitywalls)
                             Supports(Supports.Count - 1).CheckForNodesAboveSoil(walls, gravitywalls, Topography)
                         Else
                             Supports.Add(New FE_Support)

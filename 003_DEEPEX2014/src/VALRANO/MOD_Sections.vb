@@ -2,7 +2,6 @@ Imports System.Xml
 Imports System.Drawing
 Imports System.Drawing.Graphics
 Imports System.Drawing.Drawing2D
-Imports System.Drawing.Pen
 Imports System.Collections.Generic
 Imports System.Math
 Namespace DEEPEX2014

@@ -443,7 +443,7 @@ Partial Module Reports
             End If
         End Sub
 
-        Public Function addSpace(ByVal pixels As Integer) As Integer
+        Public Function addSpace(Optional ByVal pixels As Integer = 4) As Integer
             position += pixels
             Return position
         End Function
@@ -609,7 +609,7 @@ Partial Module Reports
         ''' <param name="headerRows">The amount of rows at the top which is the header of the table</param>
         ''' <returns>The table added</returns>
         ''' <remarks></remarks>
-        Public Function addTable(ByVal left As Integer, ByRef columnWidths() As Integer, ByRef data(,) As String, ByVal borders As BorderSide, ByVal font As Font, ByVal headerRows As Integer, ByVal keepTogether As Boolean) As XRTable
+        Public Function addTable(ByVal left As Integer, ByRef columnWidths() As Integer, ByRef data(,) As String, ByVal borders As BorderSide, ByVal font As Font, Optional ByVal headerRows As Integer = 1, Optional ByVal keepTogether As Boolean = True) As XRTable
             ' Defaults: black text, white and light cyan alternating rows, a light cyan header,
             ' and no title.
             Return addTable(left, Nothing, columnWidths, data, borders, font, Color.Black, Color.White, Color.LightCyan, headerRows, Color.LightCyan, keepTogether)
@@ -627,7 +627,7 @@ Partial Module Reports
         ''' <param name="headerRows">The amount of rows at the top which is the header of the table</param>
         ''' <returns>The table added</returns>
         ''' <remarks></remarks>
-        Public Function addTable(ByVal left As Integer, ByRef title As String, ByRef columnWidths() As Integer, ByRef data(,) As String, ByVal borders As BorderSide, ByVal font As Font, ByVal headerRows As Integer, ByVal keepTogether As Boolean) As XRTable
+        Public Function addTable(ByVal left As Integer, ByRef title As String, ByRef columnWidths() As Integer, ByRef data(,) As String, ByVal borders As BorderSide, ByVal font As Font, Optional ByVal headerRows As Integer = 1, Optional ByVal keepTogether As Boolean = True) As XRTable
             Return addTable(left, title, columnWidths, data, borders, font, Color.Black, Color.White, Color.LightCyan, headerRows, Color.LightCyan, keepTogether)
         End Function
 
