@@ -25,7 +25,7 @@ Partial Module MOD_DeepCalculator
                 ' last stage index.
                 For N As Integer = 0 To nS
 
-                    If (DS.Staging(Windex).S(N).AnyWallIsActive()) Then
+                    If (DS.Staging(Windex).S(N).AnyWallIsActive) Then
                         Dim CalcW As Boolean = False 'just to see if we did calculate any wave values
 
                         '1.0 calculate fluid analysis
@@ -58,7 +58,7 @@ Partial Module MOD_DeepCalculator
             If (AnyWaves = False) Then
                 Dim nS As Integer = DS.GetNumberOfStages()
                 For N As Integer = 0 To nS
-                    If (DS.Staging(Windex).S(N).AnyWallIsActive()) Then
+                    If (DS.Staging(Windex).S(N).AnyWallIsActive) Then
                         AnyWaves = True
                         Exit For
                     End If
@@ -73,7 +73,7 @@ Partial Module MOD_DeepCalculator
 
             For N As Integer = 0 To nST 'so basically here we go through all of the stages
 
-                If (DS.Staging(Windex).S(N).AnyWallIsActive()) Then
+                If (DS.Staging(Windex).S(N).AnyWallIsActive) Then
                     ' Only stages with a wave design method produce surcharges. Flood-only stages
                     ' were calculated in the first pass but add nothing to WaveLoads here.
                     If (DS.Staging(Windex).S(N).WaveSettings.DesignMethod > 0) Then

@@ -46,7 +46,7 @@ Partial Public Class DeepMainElegant
 
             ' If this throws, the icon change and the tree update below are skipped. Links are
             ' still examined and views are still refreshed.
-            ApplyUpdateCommandWithAsk(Project3D, MyChk, MySG, MyContext, True, 0, True, MyUnd, 0, 0, MyUndoTextSS, MyUndoTextAction, True, False)
+            DeepCommandCenters.ApplyUpdateCommandWithAsk(Project3D, MyChk, MySG, MyContext, True, 0, True, MyUnd, 0, 0, MyUndoTextSS, MyUndoTextAction, True, False)
 
             'change icons:
             Me.RibbonDrop_WaterMode.SmallImages.SetImage(Elegant.Ui.RibbonGroupState.Normal, Me.RBTM_Water_UnconfinedFlow.SmallImages.GetImage(Elegant.Ui.RibbonGroupState.Normal))
@@ -90,7 +90,7 @@ Partial Public Class DeepMainElegant
             MyUnd = ListOfCheckedItemsFromCheckListBox(CHK_UseWall)
 
             MyBackUp.BackUpProject(Project3D, 1, DesignSection.ListOfLinkedDS(Project3D.DesignSections, MyChk))
-            ApplyUpdateCommandWithAsk(Project3D, MyChk, MySG, MyContext, True, 0, True, MyUnd, 0, 0, MyUndoTextSS, MyUndoTextAction, True, False)
+            DeepCommandCenters.ApplyUpdateCommandWithAsk(Project3D, MyChk, MySG, MyContext, True, 0, True, MyUnd, 0, 0, MyUndoTextSS, MyUndoTextAction, True, False)
 
             'change icons:
             Me.RibbonDrop_WaterMode.SmallImages.SetImage(Elegant.Ui.RibbonGroupState.Normal, Me.RBTM_Water_UserMode.SmallImages.GetImage(Elegant.Ui.RibbonGroupState.Normal))
@@ -131,7 +131,7 @@ Partial Public Class DeepMainElegant
 
             ' MyVALB takes the place of the fixed True used by the mode commands. The caller's
             ' value is what gets applied, so one method turns the option on or off.
-            ApplyUpdateCommandWithAsk(Project3D, MyChk, MySG, MyContext, MyVALB, 0, True, MyUnd, 0, 0, MyUndoTextSS, MyUndoTextAction, True, False)
+            DeepCommandCenters.ApplyUpdateCommandWithAsk(Project3D, MyChk, MySG, MyContext, MyVALB, 0, True, MyUnd, 0, 0, MyUndoTextSS, MyUndoTextAction, True, False)
             Try
                 Call Update_GenTreeStageAssumptions(MyChk, MySG, Project3D.DesignSections, TREE_ALL, Project3D)
             Catch ex As Exception
@@ -165,7 +165,7 @@ Partial Public Class DeepMainElegant
 
             MyUnd = ListOfCheckedItemsFromCheckListBox(CHK_UseWall)
             MyBackUp.BackUpProject(Project3D, 1, DesignSection.ListOfLinkedDS(Project3D.DesignSections, MyChk))
-            ApplyUpdateCommandWithAsk(Project3D, MyChk, MySG, MyContext, True, 0, True, MyUnd, 0, 0, MyUndoTextSS, MyUndoTextAction, True, False)
+            DeepCommandCenters.ApplyUpdateCommandWithAsk(Project3D, MyChk, MySG, MyContext, True, 0, True, MyUnd, 0, 0, MyUndoTextSS, MyUndoTextAction, True, False)
             'change icons:
             Me.RibbonDrop_WaterMode.SmallImages.SetImage(Elegant.Ui.RibbonGroupState.Normal, Me.RBTM_Water_Transient.SmallImages.GetImage(Elegant.Ui.RibbonGroupState.Normal))
             Me.RibbonDrop_WaterMode.LargeImages.SetImage(Elegant.Ui.RibbonGroupState.Normal, Me.RBTM_Water_Transient.LargeImages.GetImage(Elegant.Ui.RibbonGroupState.Normal))

@@ -330,7 +330,7 @@ Partial Public Class DeepMainElegant
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
 
 
-        ExportControlForLocalization(Me)
+        MOD_Localization.ExportControlForLocalization(Me)
 
 
     End Sub

@@ -475,7 +475,7 @@ PlanTabFound:
             Dim bOKgeol = myCPT.ImportFile(Project3D.CPTlogs, Project3D.GeneralInfo)
             If bOKgeol Then
                 Dim asdf As New FRM_CPT(0)
-                Update_GenTree(TREE_ALL, Project3D.DesignSections, Project3D.Soils, Project3D.Borings, Project3D.Buildings, Project3D.Footings, Project3D.Tiebacks, Project3D.Struts, Project3D.Slabs, , 1, , Project3D)
+                Update_GenTree(TREE_ALL, Project3D.DesignSections, Project3D.Soils, Project3D.Borings, Project3D.Buildings, Project3D.Footings, Project3D.Tiebacks, Project3D.Struts, Project3D.Slabs, False, 1, False, Project3D)
 
             End If
 
@@ -490,8 +490,8 @@ PlanTabFound:
         Try
             Dim frmEstimation As FRM_SoilEstimateEquations = New FRM_SoilEstimateEquations(nDesignSection, True)
 
-            Update_GenTree(TREE_ALL, Project3D.DesignSections, Project3D.Soils, Project3D.Borings, Project3D.Buildings, Project3D.Footings, Project3D.Tiebacks, Project3D.Struts, Project3D.Slabs, , 1, , Project3D)
-            Update_GenTree(TREE_ALL, Project3D.DesignSections, Project3D.Soils, Project3D.Borings, Project3D.Buildings, Project3D.Footings, Project3D.Tiebacks, Project3D.Struts, Project3D.Slabs, , 2, , Project3D)
+            Update_GenTree(TREE_ALL, Project3D.DesignSections, Project3D.Soils, Project3D.Borings, Project3D.Buildings, Project3D.Footings, Project3D.Tiebacks, Project3D.Struts, Project3D.Slabs, False, 1, False, Project3D)
+            Update_GenTree(TREE_ALL, Project3D.DesignSections, Project3D.Soils, Project3D.Borings, Project3D.Buildings, Project3D.Footings, Project3D.Tiebacks, Project3D.Struts, Project3D.Slabs, False, 2, False, Project3D)
 
             Update_BoringListElegant(ListBoringDS, Project3D.Borings)
             ' Every design section is reset, not only the current one, after the borings and tree
@@ -522,10 +522,10 @@ PlanTabFound:
             sEr = lstr(5209)
             sTitle = lstr(5210)
             Dim asdf As New FRM_CPT(0)
-            Update_GenTree(TREE_ALL, Project3D.DesignSections, Project3D.Soils, Project3D.Borings, Project3D.Buildings, Project3D.Footings, Project3D.Tiebacks, Project3D.Struts, Project3D.Slabs, , 1, , Project3D)
+            Update_GenTree(TREE_ALL, Project3D.DesignSections, Project3D.Soils, Project3D.Borings, Project3D.Buildings, Project3D.Footings, Project3D.Tiebacks, Project3D.Struts, Project3D.Slabs, False, 1, False, Project3D)
             ' This second tree pass passes False where the import handler leaves the argument at
             ' its default.
-            Update_GenTree(TREE_ALL, Project3D.DesignSections, Project3D.Soils, Project3D.Borings, Project3D.Buildings, Project3D.Footings, Project3D.Tiebacks, Project3D.Struts, Project3D.Slabs, , 2, False, Project3D)
+            Update_GenTree(TREE_ALL, Project3D.DesignSections, Project3D.Soils, Project3D.Borings, Project3D.Buildings, Project3D.Footings, Project3D.Tiebacks, Project3D.Struts, Project3D.Slabs, False, 2, False, Project3D)
         Catch
             MsgBox(sEr, , sTitle)
         End Try

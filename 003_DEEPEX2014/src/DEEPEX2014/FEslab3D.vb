@@ -538,7 +538,7 @@ Public Class FEslab3D
 
 #Region "graphics"
     ''' <summary>Triangles of the given corner lists as one drawable, one colour per vertex.</summary>
-    Private Shared Function TriangleMesh(ByVal P As List(Of Double()), ByVal C As List(Of Color)) As GraphicsObjectInt
+    Private Shared Function TriangleMesh(ByVal P As List(Of Double()), ByVal Cols As List(Of Color)) As GraphicsObjectInt
         Dim g As New GraphicsObjectInt
         Dim nt As Integer = P.Count \ 3
         ReDim g.vertices(9 * nt - 1), g.normals(9 * nt - 1), g.colors(9 * nt - 1), g.indices(3 * nt - 1)
@@ -551,7 +551,7 @@ Public Class FEslab3D
                     g.vertices(9 * t + 3 * k + d) = P(3 * t + k)(d)
                     g.normals(9 * t + 3 * k + d) = n(d) / ln
                 Next
-                Dim col = C(3 * t + k)
+                Dim col = Cols(3 * t + k)
                 g.colors(9 * t + 3 * k) = col.R / 255.0F : g.colors(9 * t + 3 * k + 1) = col.G / 255.0F : g.colors(9 * t + 3 * k + 2) = col.B / 255.0F
                 g.indices(3 * t + k) = 3 * t + k
             Next
@@ -559,12 +559,12 @@ Public Class FEslab3D
         Return g
     End Function
     Public Sub updateGraphics_Pre()
-        Dim P As New List(Of Double()), C As New List(Of Color)
+        Dim P As New List(Of Double()), Cols As New List(Of Color)
         For Each t In meshTriangles
             P.Add({t.p1.x, t.p1.y, t.p1.z}) : P.Add({t.p2.x, t.p2.y, t.p2.z}) : P.Add({t.p3.x, t.p3.y, t.p3.z})
-            C.Add(Mycolor) : C.Add(Mycolor) : C.Add(Mycolor)
+            Cols.Add(Mycolor) : Cols.Add(Mycolor) : Cols.Add(Mycolor)
         Next
-        graphicObjects3D_pre = TriangleMesh(P, C)
+        graphicObjects3D_pre = TriangleMesh(P, Cols)
     End Sub
     Public Sub updateGraphics_Pre_Holes(ByRef stg As Integer)
         For Each hl In SlabHoles : hl.updateGraphics_Pre(stg) : Next
@@ -580,7 +580,7 @@ Public Class FEslab3D
     End Sub
     ''' <summary>The mesh, grey where an element is off in stg; extrudeView shows both faces at ±h/2.</summary>
     Public Sub updateGraphics_Mesh(ByRef stg As Integer, ByRef extrudeView As Boolean)
-        Dim P As New List(Of Double()), C As New List(Of Color)
+        Dim P As New List(Of Double()), Cols As New List(Of Color)
         Dim nv() As Double = {WallPlane.a, WallPlane.b, WallPlane.c}
         Dim ln As Double = Math.Sqrt(nv(0) ^ 2 + nv(1) ^ 2 + nv(2) ^ 2)
         Dim offs() As Double = If(extrudeView And ln > 0, {-h / 2, h / 2}, {0.0})
@@ -590,11 +590,11 @@ Public Class FEslab3D
                 If fe.Active IsNot Nothing AndAlso stg >= 0 AndAlso stg <= fe.Active.GetUpperBound(0) AndAlso Not fe.Active(stg) Then col = Color.DarkSlateGray
                 For Each n In {fe.N1, fe.N2, fe.N3}
                     P.Add({n.x + o * nv(0) / Math.Max(ln, 1.0E-30), n.y + o * nv(1) / Math.Max(ln, 1.0E-30), n.z + o * nv(2) / Math.Max(ln, 1.0E-30)})
-                    C.Add(col)
+                    Cols.Add(col)
                 Next
             Next
         Next
-        graphicObjects3D_mesh = TriangleMesh(P, C)
+        graphicObjects3D_mesh = TriangleMesh(P, Cols)
     End Sub
     Public Sub renderGraphics_Mesh()
         If graphicObjects3D_mesh Is Nothing Then Return
@@ -614,7 +614,7 @@ Public Class FEslab3D
     End Sub
     ''' <summary>The mesh coloured by result slabFEMresults at the corners, deformed by deformscale when showdeform.</summary>
     Public Sub updateGraphics_Post(ByRef stg As Integer, ByRef extrudeView As Boolean, ByRef slabFEMresults As Integer, ByRef shellResultsCoordinator As shellResultsCoordinator, ByRef showdeform As Boolean, ByRef deformscale As Double)
-        Dim P As New List(Of Double()), C As New List(Of Color)
+        Dim P As New List(Of Double()), Cols As New List(Of Color)
         For Each fe In slabElements
             If fe.Active IsNot Nothing AndAlso stg >= 0 AndAlso stg <= fe.Active.GetUpperBound(0) AndAlso Not fe.Active(stg) Then Continue For
             Dim ns = {fe.N1, fe.N2, fe.N3}
@@ -641,10 +641,10 @@ Public Class FEslab3D
                     Case 14 : val = Math.Sqrt(fe.S11g(c) ^ 2 + fe.S22g(c) ^ 2)
                     Case Else : val = Math.Sqrt(n.ux ^ 2 + n.uy ^ 2)
                 End Select
-                C.Add(shellResultsCoordinator.getColor(val, slabFEMresults))
+                Cols.Add(shellResultsCoordinator.getColor(val, slabFEMresults))
             Next
         Next
-        graphicObjects3D_post = TriangleMesh(P, C)
+        graphicObjects3D_post = TriangleMesh(P, Cols)
     End Sub
     Public Sub renderGraphics_Post()
         If graphicObjects3D_post Is Nothing Then Return

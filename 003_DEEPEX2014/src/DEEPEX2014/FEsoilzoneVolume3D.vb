@@ -35,7 +35,7 @@ Public Class FEsoilzoneVolume3D
         volume.volumeElements.Clear()
         volume.volumeNodes.Clear()
         Dim seen As New HashSet(Of Integer)
-        For Each e In soilElements
+        For Each e As FEquadTetrahedral3D In soilElements
             If volume.pointInVolume(e.xc, e.yc, e.zc) Then
                 volume.volumeElements.Add(e)
                 For Each n In {e.N1, e.N2, e.N3, e.N4}

@@ -9,7 +9,7 @@ Partial Public Class FRM_BreakwaterWizard
     ''' <summary>
     ''' Set only by BTNOk. It decides whether the edits are written back.
     ''' </summary>
-    Private GetVals As Boolean = False
+    Public GetVals As Boolean = False
     Private SoilStartIndex As Integer = 0
 
     ''' <summary>

@@ -25,7 +25,7 @@ Partial Public Class FRM_ConcreteSectionsNew
     ''' <summary>
     ''' This is an instance field, so each open form has its own GetVals flag, starting False.
     ''' </summary>
-    Private GetVals As Boolean = False
+    Public GetVals As Boolean = False
 
     ''' <summary>
     ''' Drawing command codes. COMM_Current starts at 0, which matches none of the three draw codes,

@@ -107,7 +107,7 @@ Partial Friend Class FRM_DrawGenericTunnel
         ' With skiplastpoint the last model point is left out of the grid only; the model list
         ' keeps it. An empty point list adds no rows.
         For i = 0 To GenericTunTemp.ExPolUser.pointlist.Count - 1 - remove
-            If GenericTunTemp.ExPolUser.pointlist(i).type = userSegment.type.Line Then
+            If GenericTunTemp.ExPolUser.pointlist(i).type = userSegment.type_line Then
                 DGV_externalR.Rows.Add({GenericTunTemp.ExPolUser.pointlist(i).x, GenericTunTemp.ExPolUser.pointlist(i).y, "line", "N/A", "N/A"})
                 ' Line rows show "N/A" in the third-point columns, and those cells are disabled so
                 ' they cannot be edited.
@@ -141,7 +141,7 @@ Partial Friend Class FRM_DrawGenericTunnel
         fire_internalR = False
         DGV_internalR.Rows.Clear()
         For i = 0 To GenericTunTemp.IntPolUser(id).pointlist.Count - 1 - remove
-            If GenericTunTemp.IntPolUser(id).pointlist(i).type = userSegment.type.Line Then
+            If GenericTunTemp.IntPolUser(id).pointlist(i).type = userSegment.type_line Then
                 DGV_internalR.Rows.Add({GenericTunTemp.IntPolUser(id).pointlist(i).x, GenericTunTemp.IntPolUser(id).pointlist(i).y, "line", "N/A", "N/A"})
                 disable3rdPointCells(DGV_internalR, DGV_internalR.Rows.Count - 1)
             Else

@@ -382,9 +382,9 @@ Partial Public Class FRM_DrawPlanNew
                             Catch ex As Exception
                             End Try
 
-                            PosInitNode = New Dpoint(Xcur, Ycur)
+                            PosInitNode = New Dpoint With {.X = Xcur, .Y = Ycur}
                         Else
-                            PosTempNode = New Dpoint(Xcur, Ycur)
+                            PosTempNode = New Dpoint With {.X = Xcur, .Y = Ycur}
                         End If
                         SEL_T = SEL_ITEM_TOPOGRAPH
                         SEL_i = myDetectedGraphIndex(0)
@@ -424,9 +424,9 @@ Partial Public Class FRM_DrawPlanNew
                             Catch ex As Exception
                             End Try
 
-                            PosInitNode = New Dpoint(Xcur, Ycur)
+                            PosInitNode = New Dpoint With {.X = Xcur, .Y = Ycur}
                         Else
-                            PosTempNode = New Dpoint(Xcur, Ycur)
+                            PosTempNode = New Dpoint With {.X = Xcur, .Y = Ycur}
                         End If
                         SEL_T = SEL_ITEM_SENSORGRAPH
                         SEL_i = myDetectedGraphIndex(0)
@@ -466,9 +466,9 @@ Partial Public Class FRM_DrawPlanNew
                             Catch ex As Exception
                             End Try
 
-                            PosInitNode = New Dpoint(Xcur, Ycur)
+                            PosInitNode = New Dpoint With {.X = Xcur, .Y = Ycur}
                         Else
-                            PosTempNode = New Dpoint(Xcur, Ycur)
+                            PosTempNode = New Dpoint With {.X = Xcur, .Y = Ycur}
                         End If
                         SEL_T = SEL_ITEM_SENSORGRAPH
                         SEL_i = myDetectedGraphIndex(0)

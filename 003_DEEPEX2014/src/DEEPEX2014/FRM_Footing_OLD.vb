@@ -601,19 +601,19 @@ Public Class FRM_Footing_OLD
         ' Column indexes follow the designer order: name, x, y, length, rotation, edit.
         Select Case e.ColumnIndex
             Case 0
-                tempFT.Piles(I).MyPile.MyPile.Name() = DGV_PILES(0, I).Value
+                tempFT.Piles(I).MyPile.MyPile.Name = DGV_PILES(0, I).Value
 
             Case 1
 
-                tempFT.Piles(I).localX() = DGV_PILES(1, I).Value
+                tempFT.Piles(I).localX = DGV_PILES(1, I).Value
             Case 2
 
-                tempFT.Piles(I).localY() = DGV_PILES(2, I).Value
+                tempFT.Piles(I).localY = DGV_PILES(2, I).Value
 
             Case 3
                 Dim length As Double = DGV_PILES(3, I).Value
             Case 4
-                tempFT.Piles(I).localROT() = DGV_PILES(4, I).Value
+                tempFT.Piles(I).localROT = DGV_PILES(4, I).Value
 
             Case 5
 

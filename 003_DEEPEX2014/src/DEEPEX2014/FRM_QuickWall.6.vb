@@ -208,7 +208,7 @@ Partial Public Class FRM_QuickWall
                 'set thickness
                 Try
                     WINPARA_SetDefaultWallMaterial(Project3D.WallSections(WE.WallProperty(i)), WE.WallIndex, MyMat, myWT, Project3D.Concrete, Project3D.Steel, .DesignSections(nDS).ShapeType, Project3D.Timber, Project3D.RebarSteel)
-                    [iS] = PAR_GEN_WALL_TH(Project3D.WallSections(WE.WallProperty(i)), myWT, Project3D.GeneralInfo.UnitSystem, Project3D.GeneralInfo, Myissue,, , .DesignSections(nDS).ShapeType, .DesignSections(nDS).MyWall(WE.WallIndex), Project3D, .DesignSections(nDS).IgnoreWallHoopAction)
+                    [iS] = PAR_GEN_WALL_TH(Project3D.WallSections(WE.WallProperty(i)), myWT, Project3D.GeneralInfo.UnitSystem, Project3D.GeneralInfo, Myissue, "", False, .DesignSections(nDS).ShapeType, .DesignSections(nDS).MyWall(WE.WallIndex), Project3D, .DesignSections(nDS).IgnoreWallHoopAction)
                     DGR.Item(2, i).Value = Math.Round([iS], 3)
                 Catch ex As Exception
                     ' A failed thickness calculation shows 0 rather than stopping the fill.
@@ -244,7 +244,7 @@ Partial Public Class FRM_QuickWall
                                 ' The wall index passed here is 0, not the element's WallIndex
                                 ' used when the grid is filled.
                                 WINPARA_SetDefaultWallMaterial(.WallSections(mySel), 0, MyMat, myWT, Project3D.Concrete, Project3D.Steel, .DesignSections(nDS).ShapeType, Project3D.Timber, Project3D.RebarSteel)
-                                [iS] = PAR_GEN_WALL_TH(.WallSections(mySel), myWT, Project3D.GeneralInfo.UnitSystem, Project3D.GeneralInfo, Myissue,, , .DesignSections(nDS).ShapeType, .DesignSections(nDS).MyWall(MyWindex), Project3D, .DesignSections(nDS).IgnoreWallHoopAction)
+                                [iS] = PAR_GEN_WALL_TH(.WallSections(mySel), myWT, Project3D.GeneralInfo.UnitSystem, Project3D.GeneralInfo, Myissue, "", False, .DesignSections(nDS).ShapeType, .DesignSections(nDS).MyWall(MyWindex), Project3D, .DesignSections(nDS).IgnoreWallHoopAction)
                                 DGR.Item(2, i).Value = Math.Round([iS], 3)
                             Catch ex As Exception
                                 DGR.Item(2, i).Value = 0
@@ -279,7 +279,7 @@ Partial Public Class FRM_QuickWall
                             'reset defaults
                             Try
                                 WINPARA_SetDefaultWallMaterial(Project3D.WallSections(mySel), 0, MyMat, myWT, Project3D.Concrete, Project3D.Steel, .DesignSections(nDS).ShapeType, Project3D.Timber, Project3D.RebarSteel)
-                                [iS] = PAR_GEN_WALL_TH(Project3D.WallSections(mySel), myWT, Project3D.GeneralInfo.UnitSystem, Project3D.GeneralInfo, Myissue,, , .DesignSections(nDS).ShapeType, .DesignSections(nDS).MyWall(MyWindex), Project3D, .DesignSections(nDS).IgnoreWallHoopAction)
+                                [iS] = PAR_GEN_WALL_TH(Project3D.WallSections(mySel), myWT, Project3D.GeneralInfo.UnitSystem, Project3D.GeneralInfo, Myissue, "", False, .DesignSections(nDS).ShapeType, .DesignSections(nDS).MyWall(MyWindex), Project3D, .DesignSections(nDS).IgnoreWallHoopAction)
                                 ' User-defined sections use the first user beam's t, the same rule
                                 ' as in DGR_CellMove.
                                 If Project3D.WallSections(mySel).WallType = WallTypes.UserDefined Then [iS] = Project3D.WallSections(mySel).UserBeams(0).t
@@ -393,7 +393,7 @@ Partial Public Class FRM_QuickWall
             Try
                 With Project3D
                     WINPARA_SetDefaultWallMaterial(Project3D.WallSections(iSec), 0, MyMat, myWT, Project3D.Concrete, Project3D.Steel, .DesignSections(nDS).ShapeType, Project3D.Timber, Project3D.RebarSteel)
-                    [iS] = PAR_GEN_WALL_TH(Project3D.WallSections(iSec), myWT, Project3D.GeneralInfo.UnitSystem, Project3D.GeneralInfo, Myissue,, , .DesignSections(nDS).ShapeType, .DesignSections(nDS).MyWall(MyWindex), Project3D, .DesignSections(nDS).IgnoreWallHoopAction)
+                    [iS] = PAR_GEN_WALL_TH(Project3D.WallSections(iSec), myWT, Project3D.GeneralInfo.UnitSystem, Project3D.GeneralInfo, Myissue, "", False, .DesignSections(nDS).ShapeType, .DesignSections(nDS).MyWall(MyWindex), Project3D, .DesignSections(nDS).IgnoreWallHoopAction)
                     ' User-defined sections show the first user beam's t instead of the computed
                     ' thickness. An empty UserBeams throws, and the cell gets 0.
                     If Project3D.WallSections(iSec).WallType = WallTypes.UserDefined Then [iS] = Project3D.WallSections(iSec).UserBeams(0).t

@@ -8,7 +8,7 @@ Namespace DEEPEX2014
 Partial Public Class FRM_SeismicNew
     Inherits System.Windows.Forms.Form
 
-    Private GetValues As Boolean = False
+    Public GetValues As Boolean = False
 
     Private IsUpdatingB As Boolean = True
 

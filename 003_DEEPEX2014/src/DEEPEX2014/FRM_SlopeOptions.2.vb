@@ -2,7 +2,7 @@ Namespace DEEPEX2014
 Partial Public Class FRM_SlopeOptions
     Inherits System.Windows.Forms.Form
 
-    Dim getmyvals As Boolean = False 'wird auf false gesetzt, da das Fenster standardmässig aufgeht. Es wird erst auf true gesetzt, wenn die Werte im Fenster bestätigt wurden
+    Public getmyvals As Boolean = False 'wird auf false gesetzt, da das Fenster standardmässig aufgeht. Es wird erst auf true gesetzt, wenn die Werte im Fenster bestätigt wurden
     ''' <summary>
     ''' Builds the form only to pass its controls to AddControlFormToXml. It never shows the dialog
     ''' and never reads or writes slope settings.

@@ -22,6 +22,6 @@ Partial Public Class FRM_Soil_Reinforcement
         AddControlFormToXml(Me, xDoc, node)
 
     End Sub
-    Private GetValues As Boolean = False
+    Public GetValues As Boolean = False
 End Class
 End Namespace

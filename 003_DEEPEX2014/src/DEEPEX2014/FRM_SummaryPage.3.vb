@@ -201,40 +201,40 @@ Partial Public Class FRM_SummaryPage
         ' setting.
         Dim BO_IncludeWallElements As Boolean = CHK_ReportWallElements.Checked
         Try
-            MOD_GlobalResults.GlobalResultSummary.PassResultsToGridALL(DGV_ALL, Project3D)
+            MOD_GlobalResults.GlobalResultSummary.PassResultsToGridALL(MOD_GlobalResults.GlobalResultSummary, DGV_ALL, Project3D)
         Catch ex As Exception
             MsgBox(ex.ToString, MsgBoxStyle.OkOnly, "ERROR: Error Generating Summary for all design sections")
         End Try
         Try
-            MOD_GlobalResults.GlobalResultSummary.PassSupportResultsToGrid(DGV_Supports, Project3D)
+            MOD_GlobalResults.GlobalResultSummary.PassSupportResultsToGrid(MOD_GlobalResults.GlobalResultSummary, DGV_Supports, Project3D)
         Catch ex As Exception
 
         End Try
 
         Try
-            MOD_GlobalResults.GlobalResultSummary.PassResultsToGridWallDetail(DGV_Wall, Project3D)
+            MOD_GlobalResults.GlobalResultSummary.PassResultsToGridWallDetail(MOD_GlobalResults.GlobalResultSummary, DGV_Wall, Project3D)
         Catch ex As Exception
 
         End Try
         Try
             ' Wall index 0 means these per-wall tables show the first wall.
-            MOD_GlobalResults.GlobalResultSummary.PassResultsToGridWallvsStage(DGV_WallVsStage, 0, Project3D)
+            MOD_GlobalResults.GlobalResultSummary.PassResultsToGridWallvsStage(MOD_GlobalResults.GlobalResultSummary, DGV_WallVsStage, 0, Project3D)
         Catch ex As Exception
 
         End Try
 
         Try
-            MOD_GlobalResults.GlobalResultSummary.PassResultsToGridSupportsVsStage(DGV_SupportsVsStage, Project3D)
+            MOD_GlobalResults.GlobalResultSummary.PassResultsToGridSupportsVsStage(MOD_GlobalResults.GlobalResultSummary, DGV_SupportsVsStage, Project3D)
         Catch ex As Exception
 
         End Try
         Try
-            MOD_GlobalResults.GlobalResultSummary.PassResultsToGridSupportsVsStageDS(DGV_SupportDS, Project3D.DesignSections(nSectionCur), True)
+            MOD_GlobalResults.GlobalResultSummary.PassResultsToGridSupportsVsStageDS(MOD_GlobalResults.GlobalResultSummary, DGV_SupportDS, Project3D.DesignSections(nSectionCur), True)
         Catch ex As Exception
 
         End Try
         Try
-            MOD_GlobalResults.GlobalResultSummary.PassResultsToGridSupportsVsStageDS(DGV_SupportsEach, Project3D.DesignSections(nSectionCur), False)
+            MOD_GlobalResults.GlobalResultSummary.PassResultsToGridSupportsVsStageDS(MOD_GlobalResults.GlobalResultSummary, DGV_SupportsEach, Project3D.DesignSections(nSectionCur), False)
         Catch ex As Exception
 
         End Try
@@ -247,7 +247,7 @@ Partial Public Class FRM_SummaryPage
 
         End Try
         Try
-            MOD_GlobalResults.GlobalResultSummary.PassResultsToGridSupportCheckVsStageDS(DGV_SupportCheckVsStage, Project3D.DesignSections(nSectionCur), False)
+            MOD_GlobalResults.GlobalResultSummary.PassResultsToGridSupportCheckVsStageDS(MOD_GlobalResults.GlobalResultSummary, DGV_SupportCheckVsStage, Project3D.DesignSections(nSectionCur), False)
         Catch ex As Exception
 
         End Try
@@ -257,22 +257,22 @@ Partial Public Class FRM_SummaryPage
 
         End Try
         Try
-            MOD_GlobalResults.GlobalResultSummary.PassResultsToGridWallShearvsStage(DGV_Shear, 0, Project3D)
+            MOD_GlobalResults.GlobalResultSummary.PassResultsToGridWallShearvsStage(MOD_GlobalResults.GlobalResultSummary, DGV_Shear, 0, Project3D)
         Catch ex As Exception
 
         End Try
         Try
-            MOD_GlobalResults.GlobalResultSummary.PassResultsToGridAllDesignSections(DGV_DSview, UpdateUnitsB, Project3D)
+            MOD_GlobalResults.GlobalResultSummary.PassResultsToGridAllDesignSections(MOD_GlobalResults.GlobalResultSummary, DGV_DSview, UpdateUnitsB, Project3D)
         Catch ex As Exception
 
         End Try
         Try
-            MOD_GlobalResults.GlobalResultSummary.PassResultsToGridAllDesignSectionsExtendedView(DGV_ExtendedSummary, UpdateUnitsB, BO_IncludeWallElements, Project3D)
+            MOD_GlobalResults.GlobalResultSummary.PassResultsToGridAllDesignSectionsExtendedView(MOD_GlobalResults.GlobalResultSummary, DGV_ExtendedSummary, UpdateUnitsB, BO_IncludeWallElements, Project3D)
         Catch ex As Exception
 
         End Try
         Try
-            MOD_GlobalResults.GlobalResultSummary.PassResultsToGridAllDesignSectionsExtendedViewOneDS(DGV_ExtendedOneDS, Project3D.DesignSections(nSectionCur), UpdateUnitsB, BO_IncludeWallElements, 0, Project3D)
+            MOD_GlobalResults.GlobalResultSummary.PassResultsToGridAllDesignSectionsExtendedViewOneDS(MOD_GlobalResults.GlobalResultSummary, DGV_ExtendedOneDS, Project3D.DesignSections(nSectionCur), UpdateUnitsB, BO_IncludeWallElements, 0, Project3D)
         Catch ex As Exception
 
         End Try

@@ -1,7 +1,7 @@
 Imports Elegant.Ui
 Namespace DEEPEX2014
 Partial Public Class FRM_UserConcreteSection
-    Dim GetValues As Boolean = False
+    Public GetValues As Boolean = False
     ' DEFINIZIONI VARIABILI PER MOUSE MOVE ECC
     Dim COMM_Current As Integer = 0
     ''' <summary>

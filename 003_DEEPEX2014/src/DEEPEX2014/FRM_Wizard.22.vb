@@ -130,7 +130,7 @@ Partial Public Class FRM_Wizard
         DS.LayerLines(1).Index = MyReliefSoil
         Dim CuLoc As Double = 0
 
-        If MyProblemType = ModMain.ProblemType_QuayWallSegmental Or MyProblemType = 16 Then
+        If MyProblemType = FRM_Wizard.ProblemType_QuayWallSegmental Or MyProblemType = 16 Then
             ' If the wall outline has no crossing at y1, CuLoc stays 0. Otherwise it is the
             ' leftmost crossing plus the first block's offset scaled by ConvDX.
             If Mod_Math.Inter_ClosedPath_MultiYatX(f.y, f.x, Xs1, y1, False) Then
@@ -153,7 +153,7 @@ Partial Public Class FRM_Wizard
         DS.LayerLines(2).PT(1) = New Dpoint With {.X = x3, .Y = y3}
         DS.LayerLines(2).PT(2) = New Dpoint With {.X = x1, .Y = y2}
         CuLoc = 0
-        If MyProblemType = ModMain.ProblemType_QuayWallSegmental Or MyProblemType = 16 Then
+        If MyProblemType = FRM_Wizard.ProblemType_QuayWallSegmental Or MyProblemType = 16 Then
             If Mod_Math.Inter_ClosedPath_MultiYatX(f.y, f.x, Xs2, y2, False) Then
                 CuLoc = Mod_Math.Array_FindMin(Xs2) + (f.Blocks(0).Offset * DS.ProjectInfo.ConvDX)
             End If
@@ -169,10 +169,10 @@ Partial Public Class FRM_Wizard
         'This next layer is the concrete block
         CuLoc = 0
         Dim pileLoc As Double = w / 2
-        If MyProblemType = ModMain.ProblemType_QuayWallSegmental Or MyProblemType = 16 Then
+        If MyProblemType = FRM_Wizard.ProblemType_QuayWallSegmental Or MyProblemType = 16 Then
             CuLoc = DS.RT_Wal(0).Blocks(0).pt(0).X
         End If
-        If MyProblemType = ModMain.ProblemType_QuayWall_WaveBarrier Then
+        If MyProblemType = FRM_Wizard.ProblemType_QuayWall_WaveBarrier Then
             CuLoc = DS.RT_Wal(0).x(0)
             pileLoc = Mod_Math.Array_FindMax(DS.RT_Wal(0).x)
         End If
@@ -180,7 +180,7 @@ Partial Public Class FRM_Wizard
             DS.LayerLines(3).PT = New Dpoint(7) {}
             DS.LayerLines(3).Index = MyBaseSoil
             DS.LayerLines(3).PT(0) = New Dpoint With {.X = ls, .Y = BaseGroundEL}
-            If MyProblemType = ModMain.ProblemType_QuayWall_WaveBarrier Then
+            If MyProblemType = FRM_Wizard.ProblemType_QuayWall_WaveBarrier Then
                 ' From here y2 holds the xQb elevation for the wave barrier.
                 y2 = xQb
                 ' Mirrors the right side about the wall. The left toe sits as far left of CuLoc as
@@ -201,7 +201,7 @@ Partial Public Class FRM_Wizard
             DS.LayerLines(3).PT(7) = New Dpoint With {.X = RS, .Y = BaseGroundEL}
         Else
 
-            If MyProblemType = ModMain.ProblemType_QuayWall_WaveBarrier Then
+            If MyProblemType = FRM_Wizard.ProblemType_QuayWall_WaveBarrier Then
                 DS.LayerLines(3).PT = New Dpoint(11) {}
                 DS.LayerLines(3).Index = MyBaseSoil
                 DS.LayerLines(3).PT(0) = New Dpoint With {.X = ls, .Y = BaseGroundEL}

@@ -243,7 +243,7 @@ Partial Public Class FormMainNew
                     Select Case Index
                         Case Is = -1
                         Case Is >= 0
-                            MyString = "Wall ID: " & Index & ", " & P3.DesignSections(nSection).GetWallSection(Index, Project3D).RETURN_WallString(
+                            MyString = "Wall ID: " & Index & ", " & RETURN_WallString(P3.DesignSections(nSection).GetWallSection(Index, Project3D),
                         vbCrLf,
                         P3.DesignSections(nSection).ProjectInfo.UnitSystem, P3.DesignSections(nSection).ProjectInfo, True, P3.DesignSections(nSection), nStage, Index, False, Project3D, Nothing)
                             MyString = MyString & vbCrLf

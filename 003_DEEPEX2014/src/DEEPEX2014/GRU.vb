@@ -141,7 +141,7 @@ Public Class GRU
             ' Text without any bracket leaves the result empty.
             If colsStr.Length > 1 Then
 
-                For Each str In colsStr
+                For Each str As String In colsStr
                     If str = "" Then Continue For
                     ' Tokens are split on CRLF, "&" and spaces. Empty tokens left by repeated
                     ' separators are skipped below.

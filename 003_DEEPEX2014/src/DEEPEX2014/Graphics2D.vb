@@ -82,7 +82,7 @@ Public Class Graphics2D
     'xcenter and ycenter are the coords of the center
     '********************************************************************************
     Sub drawFillOctagon(ByVal pen, ByVal brush, ByVal D, ByVal S, _
-                        ByVal scale, ByVal xcenter, ByVal ycenter)
+                        ByVal scale, Optional ByVal xcenter = 0, Optional ByVal ycenter = 0)
         ' D is the distance across opposite flats and S the length of each flat. The flats lie
         ' along the axes at D / 2 from the centre, and diagonal edges join their ends. The octagon
         ' is regular only when S is about 0.414 * D (D * tan 22.5°), e.g. D = 1 and S = 0.414.
@@ -181,7 +181,7 @@ Public Class Graphics2D
     'xcenter and ycenter are the coords of the center
     '********************************************************************************
     Sub drawFillCircle(ByVal pen, ByVal brush, ByVal diameter, ByVal scale, _
-                        ByVal xcenter, ByVal ycenter)
+                        Optional ByVal xcenter = 0, Optional ByVal ycenter = 0)
         ' Any error in this routine is ignored and execution moves on, so a failing call can leave
         ' nothing or only the fill drawn.
         On Error Resume Next
@@ -210,7 +210,7 @@ Public Class Graphics2D
         myBuffer.Graphics.DrawPolygon(pen, p)
     End Sub
     Sub drawCircle(ByVal pen, ByVal diameter, ByVal scale, _
-                        ByVal xcenter, ByVal ycenter)
+                        Optional ByVal xcenter = 0, Optional ByVal ycenter = 0)
         Dim xc1, yc1, xc2, yc2 As Single
         Dim i As Integer
         ' xc1, yc1 and xc2, yc2 are the top-left and bottom-right corners of the bounding box, so
@@ -257,7 +257,7 @@ Public Class Graphics2D
     'xcenter and ycenter are the coords of the center
     '********************************************************************************
     Sub drawfillPipe(ByVal pen, ByVal brush, ByVal diameter, ByVal th, ByVal scale, _
-                        ByVal xcenter, ByVal ycenter)
+                        Optional ByVal xcenter = 0, Optional ByVal ycenter = 0)
         Dim i As Integer
         Dim nf, sd, sD1 As Single
         nf = 70
@@ -296,7 +296,7 @@ Public Class Graphics2D
     'xcenter and ycenter are the coords of the center
     '********************************************************************************
     Sub drawFillRectangular(ByVal pen, ByVal brush, ByVal b, ByVal h, ByVal scaleX, ByVal scaleY _
-                        , ByVal xcenter, ByVal ycenter)
+                        , Optional ByVal xcenter = 0, Optional ByVal ycenter = 0)
         Dim xc1, yc1, xc2, yc2 As Single
         xc1 = Midwidth - scaleX * (-xcenter + b / 2)
         yc1 = Midheight - scaleY * (ycenter + h / 2)
@@ -339,7 +339,7 @@ Public Class Graphics2D
     'xcenter and ycenter are the coords of the center
     '********************************************************************************
     Sub drawRectangular(ByVal pen, ByVal brush, ByVal b, ByVal h, ByVal scaleX, ByVal scaleY _
-    , ByVal xcenter, ByVal ycenter)
+    , Optional ByVal xcenter = 0, Optional ByVal ycenter = 0)
         Dim xc1, yc1, xc2, yc2 As Single
         xc1 = Midwidth - scaleX * (-xcenter + b / 2)
         yc1 = Midheight - scaleY * (ycenter + h / 2)
@@ -540,7 +540,7 @@ Public Class Graphics2D
     ''' the shape and the base lies H below it.
     ''' </summary>
     Friend Sub drawBelledCaisson(ByVal pen, ByVal brush, ByVal WithNeck, ByVal H, ByVal W, _
-                        ByVal Ho, ByVal Wo, ByVal scaleX, ByVal ScaleY, ByVal xcenter, ByVal ycenter)
+                        ByVal Ho, ByVal Wo, ByVal scaleX, ByVal ScaleY, Optional ByVal xcenter = 0, Optional ByVal ycenter = 0)
         If WithNeck Then
             Dim nf As Object = 8
             Dim p(nf - 1) As Point

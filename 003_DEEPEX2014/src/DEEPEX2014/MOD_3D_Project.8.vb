@@ -48,11 +48,11 @@ Partial Module MOD_3D_Project
                     ' Lists skipped by this gate are not reassigned, so they keep the values of
                     ' the previous pass and are not counted.
                     If CanDetectw Then
-                        obj.valDETstr3D = Struts3D.DetectStrut3D(MyMouseCur.X, MyMouseCur.Y, SelectedItemChanged, False, MyN, D3_CurrentLevel, True)
+                        obj.valDETstr3D = DetectStrut3D(Struts3D, MyMouseCur.X, MyMouseCur.Y, SelectedItemChanged, False, MyN, D3_CurrentLevel, True)
                         If obj.valDETstr3D IsNot Nothing Then RET += obj.valDETstr3D.Count
-                        obj.valDETanch3D = Anchors3D.DetectAnchor3D(MyMouseCur.X, MyMouseCur.Y, SelectedItemChanged, False, MyN, D3_CurrentLevel, True)
+                        obj.valDETanch3D = DetectAnchor3D(Anchors3D, MyMouseCur.X, MyMouseCur.Y, SelectedItemChanged, False, MyN, D3_CurrentLevel, True)
                         If obj.valDETanch3D IsNot Nothing Then RET += obj.valDETanch3D.Count
-                        obj.valDETwales3D = WaleSegments.DetectWaleSegments3D(MyMouseCur.X, MyMouseCur.Y, SelectedItemChanged, False, MyN, D3_CurrentLevel)
+                        obj.valDETwales3D = DetectWaleSegments3D(WaleSegments, MyMouseCur.X, MyMouseCur.Y, SelectedItemChanged, False, MyN, D3_CurrentLevel)
                         If obj.valDETwales3D IsNot Nothing Then RET += obj.valDETwales3D.Count
                         ' Connections are only hit-tested above a ScaleX of 18, and the unit
                         ' factor is not applied to this test.
@@ -67,11 +67,11 @@ Partial Module MOD_3D_Project
                         End If
                     End If
 
-                    obj.valDETwallperimeter3D = WallPerimeters.DetectWallPerimeters3D(MyMouseCur.X, MyMouseCur.Y, SelectedItemChanged, True)
+                    obj.valDETwallperimeter3D = DetectWallPerimeters3D(WallPerimeters, MyMouseCur.X, MyMouseCur.Y, SelectedItemChanged, True)
                     If obj.valDETwallperimeter3D IsNot Nothing Then RET += obj.valDETwallperimeter3D.Count
 
                     If CanDetectw Then
-                        obj.valDetBorings3D = Borings.DetectBorings3D(MyMouseCur.X, MyMouseCur.Y, SelectedItemChanged, True)
+                        obj.valDetBorings3D = DetectBorings3D(Borings, MyMouseCur.X, MyMouseCur.Y, SelectedItemChanged, True)
                         If obj.valDetBorings3D IsNot Nothing Then RET += obj.valDetBorings3D.Count
                     End If
 

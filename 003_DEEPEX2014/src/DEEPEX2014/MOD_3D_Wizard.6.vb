@@ -166,7 +166,7 @@ Partial Module MOD_3D_Wizard
                                 ' An existing unlinked design section with matching support
                                 ' elevations is reused. A new section is built only when none
                                 ' matches.
-                                Dim DS_index As Integer = MOD_3D_Wizard.MatchSoeSectionToDS(P3.DesignSections, SEC_TEMP(i), TOLmatch)
+                                Dim DS_index As Integer = MOD_3D_Wizard.WizardDeepEX3D.MatchSoeSectionToDS(P3.DesignSections, SEC_TEMP(i), TOLmatch)
 
                                 Dim DeepHt As Double = WAS.ItemList(inxBefore).Dimension.x
                                 If DS_index < 0 Then

@@ -2009,46 +2009,46 @@ Public Module MOD_BuildingDamage
             If IncludeHeadersB Then
                 nCols += 1
             End If
-            ReDim GenerateDamageMaxSummaryTableAllStages(0 To 16 - 1, 0 To nCols)
+            Dim Tbl(0 To 16 - 1, 0 To nCols) As String : GenerateDamageMaxSummaryTableAllStages = Tbl
             ''set Description
             If IncludeHeadersB Then
                 i0 += 1
-                GenerateDamageMaxSummaryTableAllStages(0, i0) = "Stage"
-                GenerateDamageMaxSummaryTableAllStages(1, i0) = Mod_Math.GREEK_Epsilon & ".H.Max"
-                GenerateDamageMaxSummaryTableAllStages(2, i0) = Mod_Math.GREEK_Epsilon & ".T.Max"
-                GenerateDamageMaxSummaryTableAllStages(3, i0) = Mod_Math.GREEK_Epsilon & ".P.Max"
-                GenerateDamageMaxSummaryTableAllStages(4, i0) = Mod_Math.GREEK_BETA
-                GenerateDamageMaxSummaryTableAllStages(5, i0) = Mod_Math.GREEK_THETA & ".out"
-                GenerateDamageMaxSummaryTableAllStages(6, i0) = Mod_Math.GREEK_GAMMA & ".Max"
-                GenerateDamageMaxSummaryTableAllStages(7, i0) = Mod_Math.GREEK_GAMMA & ".Ave"
-                GenerateDamageMaxSummaryTableAllStages(8, i0) = "C.p" & " (" & MyI.UnitD & ")"
-                GenerateDamageMaxSummaryTableAllStages(9, i0) = "C.t" & " (" & MyI.UnitD & ")"
-                GenerateDamageMaxSummaryTableAllStages(10, i0) = "Cr.p" & " (" & MyI.UnitD & ")"
-                GenerateDamageMaxSummaryTableAllStages(11, i0) = "Cr.t" & " (" & MyI.UnitD & ")"
-                GenerateDamageMaxSummaryTableAllStages(12, i0) = "Max. Damage Category"
-                GenerateDamageMaxSummaryTableAllStages(13, i0) = "Cat. Cracks"
-                GenerateDamageMaxSummaryTableAllStages(14, i0) = "Cat. Boscardin"
-                GenerateDamageMaxSummaryTableAllStages(15, i0) = "Cat. Burland"
+                Tbl(0, i0) = "Stage"
+                Tbl(1, i0) = Mod_Math.GREEK_Epsilon & ".H.Max"
+                Tbl(2, i0) = Mod_Math.GREEK_Epsilon & ".T.Max"
+                Tbl(3, i0) = Mod_Math.GREEK_Epsilon & ".P.Max"
+                Tbl(4, i0) = Mod_Math.GREEK_BETA
+                Tbl(5, i0) = Mod_Math.GREEK_THETA & ".out"
+                Tbl(6, i0) = Mod_Math.GREEK_GAMMA & ".Max"
+                Tbl(7, i0) = Mod_Math.GREEK_GAMMA & ".Ave"
+                Tbl(8, i0) = "C.p" & " (" & MyI.UnitD & ")"
+                Tbl(9, i0) = "C.t" & " (" & MyI.UnitD & ")"
+                Tbl(10, i0) = "Cr.p" & " (" & MyI.UnitD & ")"
+                Tbl(11, i0) = "Cr.t" & " (" & MyI.UnitD & ")"
+                Tbl(12, i0) = "Max. Damage Category"
+                Tbl(13, i0) = "Cat. Cracks"
+                Tbl(14, i0) = "Cat. Boscardin"
+                Tbl(15, i0) = "Cat. Burland"
             End If
             ''write all result values
             For K As Integer = 0 To RES.Count - 1
                 i0 += 1
-                GenerateDamageMaxSummaryTableAllStages(0, i0) = "Stage: " & CStr(K)
-                GenerateDamageMaxSummaryTableAllStages(1, i0) = Math.Round(RES(K).SettleDamage.eH, 6)
-                GenerateDamageMaxSummaryTableAllStages(2, i0) = Math.Round(RES(K).SettleDamage.eT, 6)
-                GenerateDamageMaxSummaryTableAllStages(3, i0) = Math.Round(RES(K).SettleDamage.eP, 6)
-                GenerateDamageMaxSummaryTableAllStages(4, i0) = Math.Round(RES(K).SettleDamage.Beta, 6)
-                GenerateDamageMaxSummaryTableAllStages(5, i0) = Math.Round(RES(K).SettleDamage.ROToutOfPlane, 6)
-                GenerateDamageMaxSummaryTableAllStages(6, i0) = Math.Round(RES(K).SettleDamage.gammaMax, 6)
-                GenerateDamageMaxSummaryTableAllStages(7, i0) = Math.Round(RES(K).SettleDamage.gammaAve, 6)
-                GenerateDamageMaxSummaryTableAllStages(8, i0) = Math.Round(RES(K).SettleDamage.Cp, MyI.RoundDX + 1)
-                GenerateDamageMaxSummaryTableAllStages(9, i0) = Math.Round(RES(K).SettleDamage.Ct, MyI.RoundDX + 1)
-                GenerateDamageMaxSummaryTableAllStages(10, i0) = Math.Round(RES(K).SettleDamage.CrPmax, MyI.RoundDX + 1)
-                GenerateDamageMaxSummaryTableAllStages(11, i0) = Math.Round(RES(K).SettleDamage.CrTmax, MyI.RoundDX + 1)
-                GenerateDamageMaxSummaryTableAllStages(12, i0) = DD.ReturnDamageCatDescribe(RES(K).SettleDamage.DamageIndexMax)
-                GenerateDamageMaxSummaryTableAllStages(13, i0) = DD.ReturnDamageCatDescribe(RES(K).SettleDamage.DamageIndex_Cr)
-                GenerateDamageMaxSummaryTableAllStages(14, i0) = DD.ReturnDamageCatDescribe(RES(K).SettleDamage.DamageIndex_BoscardinCording)
-                GenerateDamageMaxSummaryTableAllStages(15, i0) = DD.ReturnDamageCatDescribe(RES(K).SettleDamage.DamageIndex_Hogging)
+                Tbl(0, i0) = "Stage: " & CStr(K)
+                Tbl(1, i0) = Math.Round(RES(K).SettleDamage.eH, 6)
+                Tbl(2, i0) = Math.Round(RES(K).SettleDamage.eT, 6)
+                Tbl(3, i0) = Math.Round(RES(K).SettleDamage.eP, 6)
+                Tbl(4, i0) = Math.Round(RES(K).SettleDamage.Beta, 6)
+                Tbl(5, i0) = Math.Round(RES(K).SettleDamage.ROToutOfPlane, 6)
+                Tbl(6, i0) = Math.Round(RES(K).SettleDamage.gammaMax, 6)
+                Tbl(7, i0) = Math.Round(RES(K).SettleDamage.gammaAve, 6)
+                Tbl(8, i0) = Math.Round(RES(K).SettleDamage.Cp, MyI.RoundDX + 1)
+                Tbl(9, i0) = Math.Round(RES(K).SettleDamage.Ct, MyI.RoundDX + 1)
+                Tbl(10, i0) = Math.Round(RES(K).SettleDamage.CrPmax, MyI.RoundDX + 1)
+                Tbl(11, i0) = Math.Round(RES(K).SettleDamage.CrTmax, MyI.RoundDX + 1)
+                Tbl(12, i0) = DD.ReturnDamageCatDescribe(RES(K).SettleDamage.DamageIndexMax)
+                Tbl(13, i0) = DD.ReturnDamageCatDescribe(RES(K).SettleDamage.DamageIndex_Cr)
+                Tbl(14, i0) = DD.ReturnDamageCatDescribe(RES(K).SettleDamage.DamageIndex_BoscardinCording)
+                Tbl(15, i0) = DD.ReturnDamageCatDescribe(RES(K).SettleDamage.DamageIndex_Hogging)
             Next
 
         End Function

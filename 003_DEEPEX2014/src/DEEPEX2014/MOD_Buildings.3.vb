@@ -417,7 +417,7 @@ Partial Module MOD_Buildings
                 Next
                 '''''''''''''''''''''''''''''''
                 'BUILDING COLUMNS AT SECTION LOCATION Y=nY
-                For Each COL In Me.Columns
+                For Each COL As BuildingColumn In Me.Columns
                     Ro = Math.Min(MyN1, COL.IsActive.GetUpperBound(0))
                     If COL.IsActive(Ro) = True Then
                         Try

@@ -1174,13 +1174,13 @@ routesfound:
                         Next
 
 
-                        For Each nodes In intersectionRoadAtoA
+                        For Each nodes As NODE In intersectionRoadAtoA
                             anIntersectionList.Add(nodes)
                         Next
-                        For Each nodes In intersectionRoadAtoAb
+                        For Each nodes As NODE In intersectionRoadAtoAb
                             anIntersectionList.Add(nodes)
                         Next
-                        For Each nodes In intersectionA
+                        For Each nodes As NODE In intersectionA
                             anIntersectionList.Add(nodes)
                         Next
                         GoTo stopfunction
@@ -1271,13 +1271,13 @@ stopfunction:
                             Next
 
 
-                            For Each nodes In intersectionRoadAtoA
+                            For Each nodes As NODE In intersectionRoadAtoA
                                 AllAcrossNodes.Add(nodes)
                             Next
-                            For Each nodes In intersectionRoadAtoAb
+                            For Each nodes As NODE In intersectionRoadAtoAb
                                 AllAcrossNodes.Add(nodes)
                             Next
-                            For Each nodes In intersectionA
+                            For Each nodes As NODE In intersectionA
                                 AllAcrossNodes.Add(nodes)
 
                             Next

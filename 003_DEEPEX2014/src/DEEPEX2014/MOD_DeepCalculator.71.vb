@@ -39,25 +39,25 @@ Partial Module MOD_DeepCalculator
         Dim nL As Integer
         Dim nR As Integer
         Dim myi As Integer
-        Dim MyB As New MOD_BoringClass.Boring(FirstLayerOnly:=False, SkipCoreLayers:=False)
+        Dim MyB As New MOD_BoringClass.Boring(False, False)
         Dim TotStages As Integer
         Dim MyWaterElev As Double
         Dim MyWaterElevR As Double
         Dim MyBoring As MOD_BoringClass.Boring
 
         'no adjustments required since using only absolute number of layers
-        MyB1.CopyTo(MyB, DeleteCoreLayers:=False, FirstLayerOnly:=False)
+        MyB1.CopyTo(MyB, False, False)
         mynlayers1 = MyB.Nlayers
 
         ' TotStages is the last stage index, so the loop below covers every stage.
         TotStages = MyST.Count - 1
-        MyBoring = New MOD_BoringClass.Boring(FirstLayerOnly:=False, SkipCoreLayers:=False)
+        MyBoring = New MOD_BoringClass.Boring(False, False)
         ' The left boring is generated once at the wall x and reused for all stages.
         DS.LayerLines(0).GenerateEquivalentBoringAtX(0, MyW.RES.x, DS, MyBoring, MySoils, P3)
         For i As Integer = 0 To MyST.Count - 1     '' set-up soil spring strengths for each stage on left side of wall
             ' Each stage starts from a fresh copy of the generated boring. Zone changes for stage
             ' i therefore never carry into stage i + 1.
-            MyBoring.CopyTo(MyB, DeleteCoreLayers:=False, FirstLayerOnly:=False)
+            MyBoring.CopyTo(MyB, False, False)
             MOD_SoilZone.SoilZone.AdjustBoringForZones(MyB, i, MyW.RES.x, MySoils, DS.SoilZones)
             Setup_LeftSoilSpringsStandardOneStage(MyB, MyW, MySoils, i, DS)
         Next
@@ -67,7 +67,7 @@ Partial Module MOD_DeepCalculator
         ' this boring.
         DS.LayerLines(0).GenerateEquivalentBoringAtX(0, MyST(0).SurfaceR(0).X, DS, MyBoring, MySoils, P3)
         For i As Integer = 0 To MyST.Count - 1     '' set-up soil spring strengths for each stage on right side of wall
-            MyBoring.CopyTo(MyB, DeleteCoreLayers:=False, FirstLayerOnly:=False)
+            MyBoring.CopyTo(MyB, False, False)
             MOD_SoilZone.SoilZone.AdjustBoringForZones(MyB, i, MyST(0).SurfaceR(0).X, MySoils, DS.SoilZones)
             Setup_RightSoilSpringsStandardOneStage(MyB, MyW, MySoils, i, DS)
         Next

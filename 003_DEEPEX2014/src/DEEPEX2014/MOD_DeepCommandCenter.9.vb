@@ -98,7 +98,7 @@ Partial Module MOD_DeepCommandCenter
             Dim S As New List(Of Soil)
             For i As Integer = 0 To P3.Soils.Count - 1
                 S.Add(New Soil)
-                P3.Soils.Item(i).CopyTo(S(i), AllData:=False)
+                P3.Soils.Item(i).CopyTo(S(i), False)
             Next
 
             Dim dSoilCode As Integer = 0

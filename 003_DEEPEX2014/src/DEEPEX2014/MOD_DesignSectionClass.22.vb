@@ -32,7 +32,7 @@ Partial Module MOD_DesignSectionClass
 
             'Walls and Members
             For Each W As MOD_WallElements.WallElement In WallElements
-                W.Move(DX:=DX, DY:=0)
+                W.Move(DX:=DX, DZ:=0)
             Next
 
             'Line Loads
@@ -87,7 +87,7 @@ Partial Module MOD_DesignSectionClass
             ' whenever stages are added or removed.
             Dim N As Integer = GetNumberOfStages()
             For Each Z As MOD_SoilZone.SoilZone In SoilZones
-                Z.SetSoilIndexesForAllStages(NStages:=N)
+                Z.SetSoilIndexesForAllStages(nST:=N)
             Next
         End Sub
 
@@ -111,7 +111,7 @@ Partial Module MOD_DesignSectionClass
         Public Sub SetStoneColumnSettings()
             Dim N As Integer = GetNumberOfStages()
             For Each Z As MOD_StoneColumn.StoneColumn In StoneColumns
-                Z.MyZone.SetSoilIndexesForAllStages(NStages:=N)
+                Z.MyZone.SetSoilIndexesForAllStages(nST:=N)
             Next
         End Sub
 
@@ -136,7 +136,7 @@ Partial Module MOD_DesignSectionClass
             For Each K As MOD_InclinometerMomentConnector.InclinometerMomentResult In L
                 ' Results pointing past the last wall are skipped.
                 If K.WallIndex > MyWallindex Then Continue For
-                Staging(K.WallIndex).S(MyN).InclinoRead = K.Clone(Clone3D:=True)
+                Staging(K.WallIndex).S(MyN).InclinoRead = K.Clone(CloneResults:=True)
                 ' Type 1 marks a stage that holds a moment fit; 0 means none.
                 Staging(K.WallIndex).S(MyN).InclinoReadType = 1
             Next

@@ -599,7 +599,7 @@ Partial Module MOD_Footings
         Sub AddListOfPilesAtPositions(ByRef localPOS As List(Of Node3D), ByRef PROTOTYPE_PILE As Helical_Pile, ByRef iP1 As Integer)
 
             Dim ir As Integer = iP1
-            For Each r In localPOS
+            For Each r As Node3D In localPOS
                 Dim FPILE As New FootingPile With {.localX = r.X, .localY = r.Y}
                 ir += 1
                 PROTOTYPE_PILE.Copy(FPILE.MyPile.MyPile)

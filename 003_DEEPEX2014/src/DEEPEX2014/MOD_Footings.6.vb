@@ -432,7 +432,7 @@ Partial Module MOD_Footings
                 Try
 
                     With PunchingResults.StageRes(MyN)
-                        For Each P In .Cases
+                        For Each P As PunchingShearPerimeter In .Cases
                             If P.PERS Is Nothing = False Then
                                 If P.PERS.Count > 0 Then
                                     For Each PG In P.PERS
@@ -450,7 +450,7 @@ Partial Module MOD_Footings
                 MyPEN.DashStyle = Drawing2D.DashStyle.Dash
                 Try
                     With PunchingResults.StageResTension(MyN)
-                        For Each P In .Cases
+                        For Each P As PunchingShearPerimeter In .Cases
                             If P.PERS Is Nothing = False Then
                                 If P.PERS.Count > 0 Then
                                     For Each PG In P.PERS

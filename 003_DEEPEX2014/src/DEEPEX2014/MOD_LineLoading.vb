@@ -353,67 +353,67 @@ Public Module MOD_LineLoading
             Dim Coeff1 As Double = 1.0, Coeff2 As Double = 1.0
             If S.UseExtendedAASHTOdefinitions = False Then
                 Select Case Type
-                    Case ModMain.LoadCode_TYPE_DEAD : Coeff1 = S.F_LP : Coeff2 = S.F_LPfavor
-                    Case ModMain.LoadCode_TYPE_LIVE : Coeff1 = S.F_LV : Coeff2 = S.F_LVfavor
+                    Case MOD_LoadTypes.LoadType.LoadType_DeadLoad : Coeff1 = S.F_LP : Coeff2 = S.F_LPfavor
+                    Case MOD_LoadTypes.LoadType.LoadType_LiveLoad : Coeff1 = S.F_LV : Coeff2 = S.F_LVfavor
                     ' A favourable earthquake load is multiplied by 0.0, so it drops out of the
                     ' design value.
-                    Case ModMain.LoadCode_TYPE_EQ : Coeff1 = S.F_EQ : Coeff2 = 0.0
-                    Case ModMain.LoadCode_TYPE_CR : Coeff1 = S.F_LP : Coeff2 = S.F_LPfavor
-                    Case ModMain.LoadCode_TYPE_DW : Coeff1 = S.F_LP : Coeff2 = S.F_LPfavor
-                    Case ModMain.LoadCode_TYPE_DDRAG : Coeff1 = S.F_LP : Coeff2 = S.F_LPfavor
-                    Case ModMain.LoadCode_TYPE_EH : Coeff1 = S.F_LP : Coeff2 = S.F_LPfavor
-                    Case ModMain.LoadCode_TYPE_EL : Coeff1 = S.F_LP : Coeff2 = S.F_LPfavor
-                    Case ModMain.LoadCode_TYPE_ES : Coeff1 = S.F_LP : Coeff2 = S.F_LPfavor
-                    Case ModMain.LoadCode_TYPE_EV : Coeff1 = S.F_LP : Coeff2 = S.F_LPfavor
-                    Case ModMain.LoadCode_TYPE_PS : Coeff1 = S.F_LP : Coeff2 = S.F_LPfavor
-                    Case ModMain.LoadCode_TYPE_SH : Coeff1 = S.F_LP : Coeff2 = S.F_LPfavor
-                    Case ModMain.LoadCode_TYPE_BR : Coeff1 = S.F_LV : Coeff2 = S.F_LVfavor
-                    Case ModMain.LoadCode_TYPE_CE : Coeff1 = S.F_LV : Coeff2 = S.F_LVfavor
-                    Case ModMain.LoadCode_TYPE_CT : Coeff1 = S.F_LV : Coeff2 = S.F_LVfavor
-                    Case ModMain.LoadCode_TYPE_CV : Coeff1 = S.F_LV : Coeff2 = S.F_LVfavor
-                    Case ModMain.LoadCode_TYPE_FR : Coeff1 = S.F_LV : Coeff2 = S.F_LVfavor
-                    Case ModMain.LoadCode_TYPE_IC : Coeff1 = S.F_LV : Coeff2 = S.F_LVfavor
-                    Case ModMain.LoadCode_TYPE_IM : Coeff1 = S.F_LV : Coeff2 = S.F_LVfavor
-                    Case ModMain.LoadCode_TYPE_LS : Coeff1 = S.F_LV : Coeff2 = S.F_LVfavor
-                    Case ModMain.LoadCode_TYPE_EX : Coeff1 = S.F_LV : Coeff2 = S.F_LVfavor
-                    Case ModMain.LoadCode_TYPE_SE : Coeff1 = S.F_LV : Coeff2 = S.F_LVfavor
-                    Case ModMain.LoadCode_TYPE_TG : Coeff1 = S.F_LV : Coeff2 = S.F_LVfavor
-                    Case ModMain.LoadCode_TYPE_TU : Coeff1 = S.F_LV : Coeff2 = S.F_LVfavor
-                    Case ModMain.LoadCode_TYPE_WA : Coeff1 = S.F_LV : Coeff2 = S.F_LVfavor
-                    Case ModMain.LoadCode_TYPE_WL : Coeff1 = S.F_LV : Coeff2 = S.F_LVfavor
-                    Case ModMain.LoadCode_TYPE_WS : Coeff1 = S.F_LV : Coeff2 = S.F_LVfavor
+                    Case MOD_LoadTypes.LoadType.LoadType_EQ : Coeff1 = S.F_EQ : Coeff2 = 0.0
+                    Case MOD_LoadTypes.LoadType.LoadType_CR : Coeff1 = S.F_LP : Coeff2 = S.F_LPfavor
+                    Case MOD_LoadTypes.LoadType.LoadType_DW : Coeff1 = S.F_LP : Coeff2 = S.F_LPfavor
+                    Case MOD_LoadTypes.LoadType.LoadType_DDRAG : Coeff1 = S.F_LP : Coeff2 = S.F_LPfavor
+                    Case MOD_LoadTypes.LoadType.LoadType_EH : Coeff1 = S.F_LP : Coeff2 = S.F_LPfavor
+                    Case MOD_LoadTypes.LoadType.LoadType_EL : Coeff1 = S.F_LP : Coeff2 = S.F_LPfavor
+                    Case MOD_LoadTypes.LoadType.LoadType_ES : Coeff1 = S.F_LP : Coeff2 = S.F_LPfavor
+                    Case MOD_LoadTypes.LoadType.LoadType_EV : Coeff1 = S.F_LP : Coeff2 = S.F_LPfavor
+                    Case MOD_LoadTypes.LoadType.LoadType_PS : Coeff1 = S.F_LP : Coeff2 = S.F_LPfavor
+                    Case MOD_LoadTypes.LoadType.LoadType_SH : Coeff1 = S.F_LP : Coeff2 = S.F_LPfavor
+                    Case MOD_LoadTypes.LoadType.LoadType_BR : Coeff1 = S.F_LV : Coeff2 = S.F_LVfavor
+                    Case MOD_LoadTypes.LoadType.LoadType_CE : Coeff1 = S.F_LV : Coeff2 = S.F_LVfavor
+                    Case MOD_LoadTypes.LoadType.LoadType_CT : Coeff1 = S.F_LV : Coeff2 = S.F_LVfavor
+                    Case MOD_LoadTypes.LoadType.LoadType_CV : Coeff1 = S.F_LV : Coeff2 = S.F_LVfavor
+                    Case MOD_LoadTypes.LoadType.LoadType_FR : Coeff1 = S.F_LV : Coeff2 = S.F_LVfavor
+                    Case MOD_LoadTypes.LoadType.LoadType_IC : Coeff1 = S.F_LV : Coeff2 = S.F_LVfavor
+                    Case MOD_LoadTypes.LoadType.LoadType_IM : Coeff1 = S.F_LV : Coeff2 = S.F_LVfavor
+                    Case MOD_LoadTypes.LoadType.LoadType_LS : Coeff1 = S.F_LV : Coeff2 = S.F_LVfavor
+                    Case MOD_LoadTypes.LoadType.LoadType_PL : Coeff1 = S.F_LV : Coeff2 = S.F_LVfavor
+                    Case MOD_LoadTypes.LoadType.LoadType_SE : Coeff1 = S.F_LV : Coeff2 = S.F_LVfavor
+                    Case MOD_LoadTypes.LoadType.LoadType_TG : Coeff1 = S.F_LV : Coeff2 = S.F_LVfavor
+                    Case MOD_LoadTypes.LoadType.LoadType_TU : Coeff1 = S.F_LV : Coeff2 = S.F_LVfavor
+                    Case MOD_LoadTypes.LoadType.LoadType_WA : Coeff1 = S.F_LV : Coeff2 = S.F_LVfavor
+                    Case MOD_LoadTypes.LoadType.LoadType_WL : Coeff1 = S.F_LV : Coeff2 = S.F_LVfavor
+                    Case MOD_LoadTypes.LoadType.LoadType_WS : Coeff1 = S.F_LV : Coeff2 = S.F_LVfavor
                 End Select
             Else
                 Select Case Type
-                    Case ModMain.LoadCode_TYPE_DEAD : Coeff1 = S.FS_DeadLoad.ValMax : Coeff2 = S.FS_DeadLoad.ValMin
-                    Case ModMain.LoadCode_TYPE_LIVE : Coeff1 = S.FS_LiveLoad.ValMax : Coeff2 = S.FS_LiveLoad.ValMin
-                    Case ModMain.LoadCode_TYPE_EQ : Coeff1 = S.FS_EQ.ValMax : Coeff2 = S.FS_EQ.ValMin
-                    Case ModMain.LoadCode_TYPE_CR : Coeff1 = S.FS_CR.ValMax : Coeff2 = S.FS_CR.ValMin
-                    Case ModMain.LoadCode_TYPE_DW : Coeff1 = S.FS_DW.ValMax : Coeff2 = S.FS_DW.ValMin
-                    Case ModMain.LoadCode_TYPE_DDRAG : Coeff1 = S.FS_DDRAG.ValMax : Coeff2 = S.FS_DDRAG.ValMin
-                    Case ModMain.LoadCode_TYPE_EH : Coeff1 = S.FS_EH.ValMax : Coeff2 = S.FS_EH.ValMin
-                    Case ModMain.LoadCode_TYPE_EL : Coeff1 = S.FS_EL.ValMax : Coeff2 = S.FS_EL.ValMin
-                    Case ModMain.LoadCode_TYPE_ES : Coeff1 = S.FS_ES.ValMax : Coeff2 = S.FS_ES.ValMin
-                    Case ModMain.LoadCode_TYPE_EV : Coeff1 = S.FS_EV.ValMax : Coeff2 = S.FS_EV.ValMin
-                    Case ModMain.LoadCode_TYPE_PS : Coeff1 = S.FS_PS.ValMax : Coeff2 = S.FS_PS.ValMin
-                    Case ModMain.LoadCode_TYPE_SH : Coeff1 = S.FS_SH.ValMax : Coeff2 = S.FS_SH.ValMin
-                    Case ModMain.LoadCode_TYPE_BR : Coeff1 = S.FS_BR.ValMax : Coeff2 = S.FS_BR.ValMin
-                    Case ModMain.LoadCode_TYPE_CE : Coeff1 = S.FS_CE.ValMax : Coeff2 = S.FS_CE.ValMin
-                    Case ModMain.LoadCode_TYPE_CT : Coeff1 = S.FS_CT.ValMax : Coeff2 = S.FS_CT.ValMin
-                    Case ModMain.LoadCode_TYPE_CV : Coeff1 = S.FS_CV.ValMax : Coeff2 = S.FS_CV.ValMin
-                    Case ModMain.LoadCode_TYPE_FR : Coeff1 = S.FS_FR.ValMax : Coeff2 = S.FS_FR.ValMin
-                    Case ModMain.LoadCode_TYPE_IC : Coeff1 = S.FS_IC.ValMax : Coeff2 = S.FS_IC.ValMin
-                    Case ModMain.LoadCode_TYPE_IM : Coeff1 = S.FS_IM.ValMax : Coeff2 = S.FS_IM.ValMin
-                    Case ModMain.LoadCode_TYPE_LS : Coeff1 = S.FS_LS.ValMax : Coeff2 = S.FS_LS.ValMin
+                    Case MOD_LoadTypes.LoadType.LoadType_DeadLoad : Coeff1 = S.FS_DeadLoad.ValMax : Coeff2 = S.FS_DeadLoad.ValMin
+                    Case MOD_LoadTypes.LoadType.LoadType_LiveLoad : Coeff1 = S.FS_LiveLoad.ValMax : Coeff2 = S.FS_LiveLoad.ValMin
+                    Case MOD_LoadTypes.LoadType.LoadType_EQ : Coeff1 = S.FS_EQ.ValMax : Coeff2 = S.FS_EQ.ValMin
+                    Case MOD_LoadTypes.LoadType.LoadType_CR : Coeff1 = S.FS_CR.ValMax : Coeff2 = S.FS_CR.ValMin
+                    Case MOD_LoadTypes.LoadType.LoadType_DW : Coeff1 = S.FS_DW.ValMax : Coeff2 = S.FS_DW.ValMin
+                    Case MOD_LoadTypes.LoadType.LoadType_DDRAG : Coeff1 = S.FS_DDRAG.ValMax : Coeff2 = S.FS_DDRAG.ValMin
+                    Case MOD_LoadTypes.LoadType.LoadType_EH : Coeff1 = S.FS_EH.ValMax : Coeff2 = S.FS_EH.ValMin
+                    Case MOD_LoadTypes.LoadType.LoadType_EL : Coeff1 = S.FS_EL.ValMax : Coeff2 = S.FS_EL.ValMin
+                    Case MOD_LoadTypes.LoadType.LoadType_ES : Coeff1 = S.FS_ES.ValMax : Coeff2 = S.FS_ES.ValMin
+                    Case MOD_LoadTypes.LoadType.LoadType_EV : Coeff1 = S.FS_EV.ValMax : Coeff2 = S.FS_EV.ValMin
+                    Case MOD_LoadTypes.LoadType.LoadType_PS : Coeff1 = S.FS_PS.ValMax : Coeff2 = S.FS_PS.ValMin
+                    Case MOD_LoadTypes.LoadType.LoadType_SH : Coeff1 = S.FS_SH.ValMax : Coeff2 = S.FS_SH.ValMin
+                    Case MOD_LoadTypes.LoadType.LoadType_BR : Coeff1 = S.FS_BR.ValMax : Coeff2 = S.FS_BR.ValMin
+                    Case MOD_LoadTypes.LoadType.LoadType_CE : Coeff1 = S.FS_CE.ValMax : Coeff2 = S.FS_CE.ValMin
+                    Case MOD_LoadTypes.LoadType.LoadType_CT : Coeff1 = S.FS_CT.ValMax : Coeff2 = S.FS_CT.ValMin
+                    Case MOD_LoadTypes.LoadType.LoadType_CV : Coeff1 = S.FS_CV.ValMax : Coeff2 = S.FS_CV.ValMin
+                    Case MOD_LoadTypes.LoadType.LoadType_FR : Coeff1 = S.FS_FR.ValMax : Coeff2 = S.FS_FR.ValMin
+                    Case MOD_LoadTypes.LoadType.LoadType_IC : Coeff1 = S.FS_IC.ValMax : Coeff2 = S.FS_IC.ValMin
+                    Case MOD_LoadTypes.LoadType.LoadType_IM : Coeff1 = S.FS_IM.ValMax : Coeff2 = S.FS_IM.ValMin
+                    Case MOD_LoadTypes.LoadType.LoadType_LS : Coeff1 = S.FS_LS.ValMax : Coeff2 = S.FS_LS.ValMin
                     ' EX keeps the plain live-load factors even when the extended definitions are
                     ' on.
-                    Case ModMain.LoadCode_TYPE_EX : Coeff1 = S.F_LV : Coeff2 = S.F_LVfavor
-                    Case ModMain.LoadCode_TYPE_SE : Coeff1 = S.FS_SE.ValMax : Coeff2 = S.FS_SE.ValMin
-                    Case ModMain.LoadCode_TYPE_TG : Coeff1 = S.FS_TG.ValMax : Coeff2 = S.FS_TG.ValMin
-                    Case ModMain.LoadCode_TYPE_TU : Coeff1 = S.FS_TU.ValMax : Coeff2 = S.FS_TU.ValMin
-                    Case ModMain.LoadCode_TYPE_WA : Coeff1 = S.FS_WA.ValMax : Coeff2 = S.FS_WA.ValMin
-                    Case ModMain.LoadCode_TYPE_WL : Coeff1 = S.FS_WL.ValMax : Coeff2 = S.FS_WL.ValMin
-                    Case ModMain.LoadCode_TYPE_WS : Coeff1 = S.FS_WS.ValMax : Coeff2 = S.FS_WS.ValMin
+                    Case MOD_LoadTypes.LoadType.LoadType_PL : Coeff1 = S.F_LV : Coeff2 = S.F_LVfavor
+                    Case MOD_LoadTypes.LoadType.LoadType_SE : Coeff1 = S.FS_SE.ValMax : Coeff2 = S.FS_SE.ValMin
+                    Case MOD_LoadTypes.LoadType.LoadType_TG : Coeff1 = S.FS_TG.ValMax : Coeff2 = S.FS_TG.ValMin
+                    Case MOD_LoadTypes.LoadType.LoadType_TU : Coeff1 = S.FS_TU.ValMax : Coeff2 = S.FS_TU.ValMin
+                    Case MOD_LoadTypes.LoadType.LoadType_WA : Coeff1 = S.FS_WA.ValMax : Coeff2 = S.FS_WA.ValMin
+                    Case MOD_LoadTypes.LoadType.LoadType_WL : Coeff1 = S.FS_WL.ValMax : Coeff2 = S.FS_WL.ValMin
+                    Case MOD_LoadTypes.LoadType.LoadType_WS : Coeff1 = S.FS_WS.ValMax : Coeff2 = S.FS_WS.ValMin
                 End Select
             End If
             ' A load acting along POS_DIR gets Coeff1 and one acting against it gets Coeff2. Zero

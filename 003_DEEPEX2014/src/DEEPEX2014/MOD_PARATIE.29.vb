@@ -324,7 +324,7 @@ ByRef MyScratch As ScratchWriter, ByRef P3 As Project3D_Deep) As Double
     ''' <param name="UseELlimit">MODIFY FORCE ALSO TO ACCOUNT FOR LIMITED EL</param>
     ''' <param name="DoALL">RETURNS THE CORRECTION ON ARBITARY SIDE - iEnd Ignored</param>
     Public Function SoilForceOnWallSide(ByRef MyW As WallResults, ByRef MyN As Integer, ByRef i0 As Integer, ByRef iEnd As Integer,
-ByRef DoALL As Boolean, ByRef MySide As Integer, ByRef UseELlimit As Boolean, ByRef ELlimit As Double) As Double
+Optional ByRef DoALL As Boolean = False, Optional ByRef MySide As Integer = 0, Optional ByRef UseELlimit As Boolean = False, Optional ByRef ELlimit As Double = 0) As Double
 
         Try
 
@@ -405,7 +405,7 @@ ByRef DoALL As Boolean, ByRef MySide As Integer, ByRef UseELlimit As Boolean, By
     End Function
 
     Public Function SurchargeForceOnWallSide(ByRef MyW As WallResults, ByRef MyN As Integer, ByRef i0 As Integer, ByRef iEnd As Integer,
-ByRef DoALL As Boolean, ByRef MySide As Integer, ByRef UseELlimit As Boolean, ByRef ELlimit As Double) As Double
+Optional ByRef DoALL As Boolean = False, Optional ByRef MySide As Integer = 0, Optional ByRef UseELlimit As Boolean = False, Optional ByRef ELlimit As Double = 0) As Double
 
         Try
 
@@ -487,7 +487,7 @@ ByRef DoALL As Boolean, ByRef MySide As Integer, ByRef UseELlimit As Boolean, By
     End Function
 
     Public Function WaterForceOnWallSide(ByRef MyW As WallResults, ByRef MyN As Integer, ByRef i0 As Integer, ByRef iEnd As Integer,
-ByRef DoALL As Boolean, ByRef MySide As Integer, ByRef UseELlimit As Boolean, ByRef ELlimit As Double) As Double
+Optional ByRef DoALL As Boolean = False, Optional ByRef MySide As Integer = 0, Optional ByRef UseELlimit As Boolean = False, Optional ByRef ELlimit As Double = 0) As Double
 
         Try
 

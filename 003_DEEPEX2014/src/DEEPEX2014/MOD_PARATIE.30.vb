@@ -18,7 +18,7 @@ Namespace DEEPEX2014
         ''' positive parts of EQJ(i) and EQI(i+1). The right side keeps only the negative parts and
         ''' returns their magnitude.
         ''' </summary>
-        Public Function EQForceOnWallSide(ByRef MyW As WallResults, ByRef MyN As Integer, ByRef i0 As Integer, ByRef iEnd As Integer, ByRef DoALL As Boolean, ByRef MySide As Integer, ByRef UseELlimit As Boolean, ByRef ELlimit As Double) As Double
+        Public Function EQForceOnWallSide(ByRef MyW As WallResults, ByRef MyN As Integer, ByRef i0 As Integer, ByRef iEnd As Integer, Optional ByRef DoALL As Boolean = False, Optional ByRef MySide As Integer = 0, Optional ByRef UseELlimit As Boolean = False, Optional ByRef ELlimit As Double = 0) As Double
             Dim i As Integer
             Dim ibegin As Integer
             Dim imax As Integer
@@ -76,7 +76,7 @@ Namespace DEEPEX2014
         ''' Same trapezoid sum as EQForceOnWallSide, but uWaveL or uWaveR are used with their sign.
         ''' Opposing values along the wall therefore cancel.
         ''' </summary>
-        Public Function WaveForceOnWallSide(ByRef MyW As WallResults, ByRef MyN As Integer, ByRef i0 As Integer, ByRef iEnd As Integer, ByRef DoALL As Boolean, ByRef MySide As Integer, ByRef UseELlimit As Boolean, ByRef ELlimit As Double) As Double
+        Public Function WaveForceOnWallSide(ByRef MyW As WallResults, ByRef MyN As Integer, ByRef i0 As Integer, ByRef iEnd As Integer, Optional ByRef DoALL As Boolean = False, Optional ByRef MySide As Integer = 0, Optional ByRef UseELlimit As Boolean = False, Optional ByRef ELlimit As Double = 0) As Double
             Dim i As Integer
             Dim ibegin As Integer
             Dim imax As Integer

@@ -5,6 +5,11 @@ Imports Newtonsoft.Json.Linq
 Namespace DEEPEX2014
 Partial Module MOD_PARATIE
     Partial Public Class SOIL_CHANGE
+        ' TYPE as the spring changes read it: the side the change applies to, mirrored by RIGID and DYN
+        ' (-1 upstream, +1 downstream, as the modulus changes write it); LAT (0) applies to both sides.
+        Public Const RIGID As Integer = -1
+        Public Const LAT As Integer = 0
+        Public Const DYN As Integer = 1
         Public TYPE As Integer                      ' 0=apply to all layers of that soil; 1=single top layer; 2=single intermediate layer; 3=single lowest layer 
         Public Soil_Index As Integer                ' index of the affcted soil (0 to n-1)
         ' variable to change can be a soil property:

@@ -228,7 +228,7 @@ Public Module MOD_Perimeters3D
         ''' Returns -1 only for an empty list; any other out-of-range i still reaches the list
         ''' indexer.
         ''' </summary>
-        Public Function N1(ByRef i As Integer) As Integer
+        Public Function N1(Optional ByRef i As Integer = 0) As Integer
             If PTS.Count = 0 Then Return -1
             Return PTS(i).N1
         End Function

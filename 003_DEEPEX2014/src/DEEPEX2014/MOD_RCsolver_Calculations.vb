@@ -630,7 +630,7 @@ Partial Public Module MOD_RCsolver_Calculations
         '##########################################################################################
         '                    2.   SET COLUMN SECTION -  UNITS
         '##########################################################################################
-        For Each col In Sections_Columns
+        For Each col As ConcreteSection In Sections_Columns
             Call col.ModifyUnits(U, DoRound)
 
             If OptResetBarsToStandard Then

@@ -337,27 +337,27 @@ Partial Module MOD_RT_WALL
 
             ' Redimensions the return value to eight columns and two header rows plus one row per
             ' used set.
-            ReDim GenerateReinforcementTable(7, MY_rows + 2)
+            Dim Tbl(7, MY_rows + 2) As String : GenerateReinforcementTable = Tbl
 
             Dim c As Integer = 65
-            GenerateReinforcementTable(0, 0) = "Row"
-            GenerateReinforcementTable(1, 0) = "Start"
-            GenerateReinforcementTable(2, 0) = "End"
-            GenerateReinforcementTable(3, 0) = "Rebar"
+            Tbl(0, 0) = "Row"
+            Tbl(1, 0) = "Start"
+            Tbl(2, 0) = "End"
+            Tbl(3, 0) = "Rebar"
 
-            GenerateReinforcementTable(4, 0) = "Space" & " (" & MyI.UnitD & ")"
-            GenerateReinforcementTable(5, 0) = "Number"
-            GenerateReinforcementTable(6, 0) = "Clear"
-            GenerateReinforcementTable(7, 0) = "Ast"
+            Tbl(4, 0) = "Space" & " (" & MyI.UnitD & ")"
+            Tbl(5, 0) = "Number"
+            Tbl(6, 0) = "Clear"
+            Tbl(7, 0) = "Ast"
 
-            GenerateReinforcementTable(0, 1) = "Number"
-            GenerateReinforcementTable(1, 1) = "Point"
-            GenerateReinforcementTable(2, 1) = "Point"
-            GenerateReinforcementTable(3, 1) = "Size"
-            GenerateReinforcementTable(4, 1) = "(" & MyI.UnitD & ")"
-            GenerateReinforcementTable(5, 1) = "Bars"
-            GenerateReinforcementTable(6, 1) = "(" & MyI.UnitD & ")"
-            GenerateReinforcementTable(7, 1) = "(" & MyI.UnitD & "2)"
+            Tbl(0, 1) = "Number"
+            Tbl(1, 1) = "Point"
+            Tbl(2, 1) = "Point"
+            Tbl(3, 1) = "Size"
+            Tbl(4, 1) = "(" & MyI.UnitD & ")"
+            Tbl(5, 1) = "Bars"
+            Tbl(6, 1) = "(" & MyI.UnitD & ")"
+            Tbl(7, 1) = "(" & MyI.UnitD & "2)"
 
 
             Dim j As Integer = 1
@@ -368,23 +368,23 @@ Partial Module MOD_RT_WALL
                     j += 1
                     ' The row number is the set's position among all sets, so numbers skip over
                     ' unused sets.
-                    GenerateReinforcementTable(0, j) = SetsJ + 1
+                    Tbl(0, j) = SetsJ + 1
 
                     ' Points are lettered from Chr(65), "A", by set index. The last set, counted
                     ' over all sets rather than used ones, ends back at "A", which closes the
                     ' outline.
-                    GenerateReinforcementTable(1, j) = Chr(c + SetsJ)
+                    Tbl(1, j) = Chr(c + SetsJ)
                     If SetsJ < RO Then
-                        GenerateReinforcementTable(2, j) = Chr(c + SetsJ + 1)
+                        Tbl(2, j) = Chr(c + SetsJ + 1)
                     Else
-                        GenerateReinforcementTable(2, j) = Chr(c)
+                        Tbl(2, j) = Chr(c)
                     End If
 
-                    GenerateReinforcementTable(3, j) = Me.REB(SetsJ).Name
-                    GenerateReinforcementTable(4, j) = Me.REB_S(SetsJ)
-                    GenerateReinforcementTable(5, j) = Me.REB_N(SetsJ)
-                    GenerateReinforcementTable(6, j) = Me.REB_C(SetsJ)
-                    GenerateReinforcementTable(7, j) = Me.REB_Ast(SetsJ)
+                    Tbl(3, j) = Me.REB(SetsJ).Name
+                    Tbl(4, j) = Me.REB_S(SetsJ)
+                    Tbl(5, j) = Me.REB_N(SetsJ)
+                    Tbl(6, j) = Me.REB_C(SetsJ)
+                    Tbl(7, j) = Me.REB_Ast(SetsJ)
 
                 End If
 

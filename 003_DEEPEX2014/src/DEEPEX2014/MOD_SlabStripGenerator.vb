@@ -1296,7 +1296,7 @@ Module MOD_SlabStripGenerator
             O.RPLACEDbot.Clear() : O.RPLACEDtop.Clear()
             ' angd is perpendicular to the bar direction and is used for the offsets across the
             ' width.
-            Dim ang As Double = Mod_Math.FindAnglefromX(O.N1global, O.N2global), angd As Double = ang + Mod_Math.PI / 2
+            Dim ang As Double = Mod_Math.FindAnglefromX(O.N1global, O.N2global), angd As Double = ang + Math.PI / 2
 
             If isPileStrip Then
                 For Each L As MOD_ConcreteSections.ReinforcementSet In O.RBOT
@@ -1461,7 +1461,7 @@ Module MOD_SlabStripGenerator
         End Sub
 
         Public Shared Sub RepositionSlabStripPlacedRebars(ByRef O As MOD_SlabStrip.SlabStripSegment, ByRef ELref As Double, ByRef T As Double)
-            Dim ang As Double = Mod_Math.FindAnglefromX(O.N1global, O.N2global), angd As Double = ang + Mod_Math.PI / 2
+            Dim ang As Double = Mod_Math.FindAnglefromX(O.N1global, O.N2global), angd As Double = ang + Math.PI / 2
             For Each R3 As MOD_SlabStrip.Rebar3D In O.RPLACEDbot
                 Dim bottom As Double = R3.offset
                 Dim n1 As New MOD_RC_Slab.Node3D() With {.Z = ELref + R3.c}

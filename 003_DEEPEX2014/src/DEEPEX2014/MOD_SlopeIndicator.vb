@@ -30,7 +30,7 @@ Module MOD_SlopeIndicator
                 Next
             End If
             MyIN.AddNewReadings = False
-            MyIN.ProcessAllReadingCalculations(MyIN.Readings, MyIN, Addnewrdgr:=False, OptProcessDates:=OptProcessDates, OptAskMultReadingsB:=OptAskMultReadingsB)
+            MyIN.ProcessAllReadingCalculations(MyIN.Readings, MyIN, False, OptProcessDates, OptAskMultReadingsB)
         End Sub
 
         ''' <summary>

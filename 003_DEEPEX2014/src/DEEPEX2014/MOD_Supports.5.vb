@@ -27,7 +27,7 @@ Partial Module MOD_Supports
         Dim IsEurocode As Double = 0
         SetDesignFactorsForSupport(DS, MyN, tempUserCode, DesignPhi, DesignFS_Anchors, DesignFS_Strut,
                 IsCodeSpecifiedLoadFactors, DesignLFD, DesignLFL,
-                DesignPhiC, DesignPhiS, DesignPhiB, DesignPhiV, FS_Accidental, IsEurocode:=IsEurocode)
+                DesignPhiC, DesignPhiS, DesignPhiB, DesignPhiV, FS_Accidental, IsEurocode)
 
         ' IsEurocode is filled as a Double, and CBool turns any nonzero value into True.
         Dim IsEurocode_Bool As Boolean = CBool(IsEurocode)

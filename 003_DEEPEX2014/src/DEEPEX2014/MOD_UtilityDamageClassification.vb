@@ -598,7 +598,7 @@ NXT:
 
             Dim n As Integer = -1
             '********************************************************************************
-            For Each e In Me.PROFS
+            For Each e As UtilityDamageProfile In Me.PROFS
                 n = n + 1
                 e.WriteToXML(w, n, "UtilityDamageProfile")
             Next
@@ -631,7 +631,7 @@ NXT:
             Next
         End Sub
         Public Sub ModifyUnits(ByRef U As UnitConversion, ByVal DoRound As Boolean)
-            For Each e In PROFS
+            For Each e As UtilityDamageProfile In PROFS
                 e.ModifyUnits(U, DoRound)
             Next
         End Sub

@@ -116,39 +116,39 @@ Public Module MOD_WallSegmentStressCheckResults
             Dim nC As Integer = 7
             ' Array is (column, row): 8 columns and two header rows plus one row per segment.
             ' Example: 3 segments give rows 0 to 4.
-            GenerateSummaryTable = New String(nC, NR + 2) {}
+            Dim Tbl As String(,) = New String(nC, NR + 2) {} : GenerateSummaryTable = Tbl
 
             Dim iR = 0
-            GenerateSummaryTable(0, iR) = "Segment"
-            GenerateSummaryTable(1, iR) = "Mmax.11"
-            GenerateSummaryTable(2, iR) = "Mmin.11"
-            GenerateSummaryTable(3, iR) = "Mmax.22"
-            GenerateSummaryTable(4, iR) = "Mmin.22"
-            GenerateSummaryTable(5, iR) = "Vmax"
-            GenerateSummaryTable(6, iR) = "Pmax"
-            GenerateSummaryTable(7, iR) = "STR.max"
+            Tbl(0, iR) = "Segment"
+            Tbl(1, iR) = "Mmax.11"
+            Tbl(2, iR) = "Mmin.11"
+            Tbl(3, iR) = "Mmax.22"
+            Tbl(4, iR) = "Mmin.22"
+            Tbl(5, iR) = "Vmax"
+            Tbl(6, iR) = "Pmax"
+            Tbl(7, iR) = "STR.max"
 
             iR += 1
-            GenerateSummaryTable(0, iR) = "Name"
-            GenerateSummaryTable(1, iR) = "(" & MyI.UnitM & ")"
-            GenerateSummaryTable(2, iR) = "(" & MyI.UnitM & ")"
-            GenerateSummaryTable(3, iR) = "(" & MyI.UnitM & ")"
-            GenerateSummaryTable(4, iR) = "(" & MyI.UnitM & ")"
-            GenerateSummaryTable(5, iR) = "(" & MyI.UnitF & ")"
-            GenerateSummaryTable(6, iR) = "(" & MyI.UnitF & ")"
-            GenerateSummaryTable(7, iR) = " "
+            Tbl(0, iR) = "Name"
+            Tbl(1, iR) = "(" & MyI.UnitM & ")"
+            Tbl(2, iR) = "(" & MyI.UnitM & ")"
+            Tbl(3, iR) = "(" & MyI.UnitM & ")"
+            Tbl(4, iR) = "(" & MyI.UnitM & ")"
+            Tbl(5, iR) = "(" & MyI.UnitF & ")"
+            Tbl(6, iR) = "(" & MyI.UnitF & ")"
+            Tbl(7, iR) = " "
 
             For Each x In RES
                 iR += 1
                 ' The name comes from the perimeter's SEGS list using the stored segment index.
-                GenerateSummaryTable(0, iR) = P3.WallPerimeters(WallPerimeterIndex).SEGS(x.WallSegmentIndex).Name
-                GenerateSummaryTable(1, iR) = Math.Round(x.GetMaxM11, MyI.RoundM)
-                GenerateSummaryTable(2, iR) = Math.Round(x.GetMinM11, MyI.RoundM)
-                GenerateSummaryTable(3, iR) = Math.Round(x.GetMaxM22, MyI.RoundM)
-                GenerateSummaryTable(4, iR) = Math.Round(x.GetMinM22, MyI.RoundM)
-                GenerateSummaryTable(5, iR) = Math.Round(x.GetVmax11, MyI.RoundF)
-                GenerateSummaryTable(6, iR) = Math.Round(x.GetPmax, MyI.RoundF)
-                GenerateSummaryTable(7, iR) = Math.Round(x.GetSTRmax, 3)
+                Tbl(0, iR) = P3.WallPerimeters(WallPerimeterIndex).SEGS(x.WallSegmentIndex).Name
+                Tbl(1, iR) = Math.Round(x.GetMaxM11, MyI.RoundM)
+                Tbl(2, iR) = Math.Round(x.GetMinM11, MyI.RoundM)
+                Tbl(3, iR) = Math.Round(x.GetMaxM22, MyI.RoundM)
+                Tbl(4, iR) = Math.Round(x.GetMinM22, MyI.RoundM)
+                Tbl(5, iR) = Math.Round(x.GetVmax11, MyI.RoundF)
+                Tbl(6, iR) = Math.Round(x.GetPmax, MyI.RoundF)
+                Tbl(7, iR) = Math.Round(x.GetSTRmax, 3)
             Next
 
         End Function
@@ -168,28 +168,28 @@ Public Module MOD_WallSegmentStressCheckResults
 
             Dim nC As Integer = 7
             ' Array is (column, row): 8 columns and two header rows plus one row per pile.
-            GenerateSummaryTableAllPiles = New String(nC, NR + 2) {}
+            Dim Tbl As String(,) = New String(nC, NR + 2) {} : GenerateSummaryTableAllPiles = Tbl
 
 
             Dim iR = 0
-            GenerateSummaryTableAllPiles(0, iR) = "Item"
-            GenerateSummaryTableAllPiles(1, iR) = "Mmax.11"
-            GenerateSummaryTableAllPiles(2, iR) = "Mmin.11"
-            GenerateSummaryTableAllPiles(3, iR) = "Mmax.22"
-            GenerateSummaryTableAllPiles(4, iR) = "Mmin.22"
-            GenerateSummaryTableAllPiles(5, iR) = "Vmax"
-            GenerateSummaryTableAllPiles(6, iR) = "Pmax"
-            GenerateSummaryTableAllPiles(7, iR) = "STR.max"
+            Tbl(0, iR) = "Item"
+            Tbl(1, iR) = "Mmax.11"
+            Tbl(2, iR) = "Mmin.11"
+            Tbl(3, iR) = "Mmax.22"
+            Tbl(4, iR) = "Mmin.22"
+            Tbl(5, iR) = "Vmax"
+            Tbl(6, iR) = "Pmax"
+            Tbl(7, iR) = "STR.max"
 
             iR += 1
-            GenerateSummaryTableAllPiles(0, iR) = "Name"
-            GenerateSummaryTableAllPiles(1, iR) = "(" & MyI.UnitM & ")"
-            GenerateSummaryTableAllPiles(2, iR) = "(" & MyI.UnitM & ")"
-            GenerateSummaryTableAllPiles(3, iR) = "(" & MyI.UnitM & ")"
-            GenerateSummaryTableAllPiles(4, iR) = "(" & MyI.UnitM & ")"
-            GenerateSummaryTableAllPiles(5, iR) = "(" & MyI.UnitF & ")"
-            GenerateSummaryTableAllPiles(6, iR) = "(" & MyI.UnitF & ")"
-            GenerateSummaryTableAllPiles(7, iR) = " "
+            Tbl(0, iR) = "Name"
+            Tbl(1, iR) = "(" & MyI.UnitM & ")"
+            Tbl(2, iR) = "(" & MyI.UnitM & ")"
+            Tbl(3, iR) = "(" & MyI.UnitM & ")"
+            Tbl(4, iR) = "(" & MyI.UnitM & ")"
+            Tbl(5, iR) = "(" & MyI.UnitF & ")"
+            Tbl(6, iR) = "(" & MyI.UnitF & ")"
+            Tbl(7, iR) = " "
 
             ' With a negative stage index only the two header rows are filled, and the data rows
             ' stay Nothing.
@@ -200,14 +200,14 @@ Public Module MOD_WallSegmentStressCheckResults
                         iR += 1
                         Dim seg = x.WallSegmentIndex
                         Dim segDx = P3.WallPerimeters(WallPerimeterIndex).SEGS(seg).GetSegmentDx(P3)
-                        GenerateSummaryTableAllPiles(0, iR) = P3.WallPerimeters(WallPerimeterIndex).SEGS(seg).Name & "-" & segDx.ItemList(y.WallItemIndex).Name
-                        GenerateSummaryTableAllPiles(1, iR) = Math.Round(y.MmaxST(MyN), MyI.RoundM)
-                        GenerateSummaryTableAllPiles(2, iR) = Math.Round(y.MminST(MyN), MyI.RoundM)
-                        GenerateSummaryTableAllPiles(3, iR) = Math.Round(y.MmaxST_YY(MyN), MyI.RoundM)
-                        GenerateSummaryTableAllPiles(4, iR) = Math.Round(y.MminST_YY(MyN), MyI.RoundM)
-                        GenerateSummaryTableAllPiles(5, iR) = Math.Round(Math.Max(y.VmaxST_YY(MyN), Math.Abs(y.VmaxST_YY(MyN))), MyI.RoundF)
-                        GenerateSummaryTableAllPiles(6, iR) = Math.Round(y.PmaxST(MyN), MyI.RoundF)
-                        GenerateSummaryTableAllPiles(7, iR) = Math.Round(y.STRmaxMST(MyN), 3)
+                        Tbl(0, iR) = P3.WallPerimeters(WallPerimeterIndex).SEGS(seg).Name & "-" & segDx.ItemList(y.WallItemIndex).Name
+                        Tbl(1, iR) = Math.Round(y.MmaxST(MyN), MyI.RoundM)
+                        Tbl(2, iR) = Math.Round(y.MminST(MyN), MyI.RoundM)
+                        Tbl(3, iR) = Math.Round(y.MmaxST_YY(MyN), MyI.RoundM)
+                        Tbl(4, iR) = Math.Round(y.MminST_YY(MyN), MyI.RoundM)
+                        Tbl(5, iR) = Math.Round(Math.Max(y.VmaxST_YY(MyN), Math.Abs(y.VmaxST_YY(MyN))), MyI.RoundF)
+                        Tbl(6, iR) = Math.Round(y.PmaxST(MyN), MyI.RoundF)
+                        Tbl(7, iR) = Math.Round(y.STRmaxMST(MyN), 3)
                     Next
                 Next
             End If

@@ -610,11 +610,11 @@ Public Sub Vcapacity_PlainPileWall(ByRef MyN As Integer, ByRef MyW As Wall, ByRe
             ' Lu1 runs from the top to the bottom wall index, and Lu2 from stage N to the
             ' elevation of stage M. The support version gets the elevation after CInt, which
             ' rounds to the nearest integer.
-            Lu1 = MOD_WallResults.Lu_Wall_At_I_noSupports(TopWallIndex, MyWres, ST, MyWres.RES.EL(BottomWallIndex), Wbeam, True)
-            Lu2 = MOD_WallResults.Lu_Wall_At_I_noSupports(Stage_ID_N, MyWres, ST, MyWres.RES.EL(Stage_ID_M), Wbeam, True)
+            Lu1 = MOD_Walls.Lu_Wall_At_I_noSupports(TopWallIndex, MyWres, ST, MyWres.RES.EL(BottomWallIndex), Wbeam, True)
+            Lu2 = MOD_Walls.Lu_Wall_At_I_noSupports(Stage_ID_N, MyWres, ST, MyWres.RES.EL(Stage_ID_M), Wbeam, True)
         Else
-            Lu1 = CDbl(MOD_WallResults.Lu_Wall_At_I_wSupports(TopWallIndex, MyWres, SP, ST, CInt(MyWres.RES.EL(BottomWallIndex)), Wbeam, Windex, True))
-            Lu2 = CDbl(MOD_WallResults.Lu_Wall_At_I_wSupports(Stage_ID_N, MyWres, SP, ST, CInt(MyWres.RES.EL(Stage_ID_M)), Wbeam, Windex, True))
+            Lu1 = CDbl(MOD_Walls.Lu_Wall_At_I_wSupports(TopWallIndex, MyWres, SP, ST, CInt(MyWres.RES.EL(BottomWallIndex)), Wbeam, Windex, True))
+            Lu2 = CDbl(MOD_Walls.Lu_Wall_At_I_wSupports(Stage_ID_N, MyWres, SP, ST, CInt(MyWres.RES.EL(Stage_ID_M)), Wbeam, Windex, True))
         End If
 
         ' RT walls are optimized in place on DS and never set DidRedesignHappen.
@@ -630,7 +630,7 @@ Public Sub Vcapacity_PlainPileWall(ByRef MyN As Integer, ByRef MyW As Wall, ByRe
                 Case 0 'a soldier pile wall
                     If Not MyWsec.UseReinforcement Then
                         DidRedesignHappen = Redesign_SoldierPileWall(MyWsec, TopWallIndex, BottomWallIndex, Stage_ID_M, Stage_ID_N, Lu1, Lu2,
-                                           DS.MySteelCode, MyR, MyI.UnitSystem, MyI, DS.SizeStandard, MyWres, P3, UserSoilModelOptions:=DS.ModelOptOptions, DS:=DS, UserSoilCodeIndex1:=UserSoilCodeIndex1)
+                                           DS.MySteelCode, MyR, MyI.UnitSystem, MyI, DS.SizeStandard, MyWres, P3, ModOpt:=DS.ModelOptOptions, DS:=DS, UserSoilCodeIndex1:=UserSoilCodeIndex1)
 
                     ElseIf MyWsec.UsePlainConcrete = False Then
                         'reinforced concrete soldier pile wall
@@ -640,7 +640,7 @@ Public Sub Vcapacity_PlainPileWall(ByRef MyN As Integer, ByRef MyW As Wall, ByRe
                     Else
 
                         'plain concrete soldier pile wall
-                        DidRedesignHappen = Redesign_PlainConcreteWall(MyWsec, TopWallIndex, BottomWallIndex, Stage_ID_M, ST, MyI.UnitSystem, MyI, MyWres)
+                        DidRedesignHappen = Redesign_PlainConcreteWall(MyWsec, TopWallIndex, BottomWallIndex, Stage_ID_M, Stage_ID_N, ST, MyI.UnitSystem, MyI, MyWres)
                     End If
                 Case 1 'sheet pile wall
                     DidRedesignHappen = Redesign_Wall_SheetPile(MyWsec, TopWallIndex, BottomWallIndex, Stage_ID_M, Stage_ID_N, Lu1, Lu2,
@@ -656,7 +656,7 @@ Public Sub Vcapacity_PlainPileWall(ByRef MyN As Integer, ByRef MyW As Wall, ByRe
                             DidRedesignHappen = Redesign_ReinforcedPileWall(MyWsec, ST, TopWallIndex, BottomWallIndex, Stage_ID_M, Stage_ID_N, Lu1, Lu2,
                                DS.MySteelCode, MyR, MyI, MyWres, P3)
                         Else
-                            DidRedesignHappen = Redesign_PlainConcreteWall(MyWsec, TopWallIndex, BottomWallIndex, Stage_ID_N, ST, MyI.UnitSystem, MyI, MyWres)
+                            DidRedesignHappen = Redesign_PlainConcreteWall(MyWsec, TopWallIndex, BottomWallIndex, Stage_ID_N, Stage_ID_M, ST, MyI.UnitSystem, MyI, MyWres)
 
                         End If
                     End If
@@ -672,7 +672,7 @@ Public Sub Vcapacity_PlainPileWall(ByRef MyN As Integer, ByRef MyW As Wall, ByRe
                             DidRedesignHappen = Redesign_ReinforcedPileWall(MyWsec, ST, TopWallIndex, BottomWallIndex, Stage_ID_M, Stage_ID_N, Lu1, Lu2,
                                    DS.MySteelCode, MyR, MyI, MyWres, P3)
                         Else
-                            DidRedesignHappen = Redesign_PlainConcreteWall(MyWsec, TopWallIndex, BottomWallIndex, Stage_ID_N, ST, MyI.UnitSystem, MyI, MyWres)
+                            DidRedesignHappen = Redesign_PlainConcreteWall(MyWsec, TopWallIndex, BottomWallIndex, Stage_ID_N, Stage_ID_M, ST, MyI.UnitSystem, MyI, MyWres)
                         End If
                     End If
 
@@ -719,7 +719,7 @@ Public Sub Vcapacity_PlainPileWall(ByRef MyN As Integer, ByRef MyW As Wall, ByRe
             ' Run for every stage after the redesign, because the section has changed and the
             ' stored capacities of earlier stages are out of date.
             Call MOD_Walls.Update_WallCapacity_M(MyWres.RES, Fdummy, J, MyI, DS.Staging(Windex).MyWall, ST(J), DS,
-                                        P3.Concrete, P3.RebarSteel, MyWsec, False, dummy11, FS, P3, MyUnbraced, Windex)
+                                        P3.Concrete, P3.RebarSteel, dummy11, FS, MyWsec, False, P3, MyUnbraced, Windex)
         Next
 
 

@@ -605,7 +605,7 @@ Module MOD_WaterFlowNet
 
             ja = Pw.GetUpperBound(0)
             jb = Pw.GetUpperBound(1)
-            For walls = 0 To DS.GetNumberOfWalls
+            For walls As Integer = 0 To DS.GetNumberOfWalls
                 With DS.Staging(walls).S(MyN)
                     'I adjusted DX to the proper one
                     Dim DX As Double = DS.GetWallSection(walls, P3).GetSectionWidth

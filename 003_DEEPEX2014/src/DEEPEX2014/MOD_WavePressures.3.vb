@@ -414,7 +414,7 @@ Partial Module MOD_WavePressures
                     ' As d/L goes to 0, x/sinh(x) goes to 1 and the factor becomes 1.1 + alpha,
                     ' for example 1.9 for breaking waves. In deep water the middle term goes to 0,
                     ' leaving 0.6 + alpha.
-                    p1_max = (0.6 + 0.5 * (4 * Math.PI * d / dWaveLength / Mod_Math.sinh(4 * Math.PI * d / dWaveLength)) ^ 2 + alphaIAI) * Hs * GammaW 'equation 1 page 957
+                    p1_max = (0.6 + 0.5 * (4 * Math.PI * d / dWaveLength / Math.Sinh(4 * Math.PI * d / dWaveLength)) ^ 2 + alphaIAI) * Hs * GammaW 'equation 1 page 957
                     ' cosh is at least 1, so p2_bot never exceeds p1_max.
                     p2_bot = p1_max / (Math.Cosh(2 * Math.PI * d / dWaveLength)) 'equation 2 page 957
                     pu_base = p2_bot

@@ -462,7 +462,7 @@ Partial Module MOD_WavePressures
         Shared Function ScourDepth_ASCE722_NonBreakingWaves(ByRef Hdesign As Double, ByRef Df As Double, ByRef Lwaves As Double) As Double
             Dim HL As Double = 0.25 * Hdesign
             Dim D1 As Double = (6.283185307179586 * Df) / Lwaves
-            Dim DB As Double = HL / (Mod_Math.sinh(D1) ^ 1.35)
+            Dim DB As Double = HL / (Math.Sinh(D1) ^ 1.35)
             DB = Math.Min(DB, Hdesign)
             Return DB
         End Function

@@ -86,7 +86,7 @@ Partial Public Class DesignSection
         If ST.mElasticLoads > 1 Or ST.UseElasticityRigidityEquations Then byY += 1
         ' WallTypeClassIndex 33 or 42 adds the Timber Code row. The write uses the same two
         ' values.
-        If MOD_DesignSectionClass.GetWallSection(0, P3).WallTypeClassIndex = 33 Or MOD_DesignSectionClass.GetWallSection(0, P3).WallTypeClassIndex = 42 Then byY += 1
+        If GetWallSection(0, P3).WallTypeClassIndex = 33 Or GetWallSection(0, P3).WallTypeClassIndex = 42 Then byY += 1
         Dim CCUB As Integer = -1
         Dim mComb As Integer = -1
         ' A combination row is counted only when the index is within LoadCombinations. If reading
@@ -396,7 +396,7 @@ Partial Public Class DesignSection
             S(1, y) = "Not found"
             If LangNumber = 1 Then S(1, y) = "N/A"
         End Try
-        If MOD_DesignSectionClass.GetWallSection(0, P3).WallTypeClassIndex = 33 Or MOD_DesignSectionClass.GetWallSection(0, P3).WallTypeClassIndex = 42 Then
+        If GetWallSection(0, P3).WallTypeClassIndex = 33 Or GetWallSection(0, P3).WallTypeClassIndex = 42 Then
             y += 1
             S(0, y) = "Timber Code:"
             ' TimberCodeIndex must index TimberCodes. This lookup sits outside any Try, so a bad

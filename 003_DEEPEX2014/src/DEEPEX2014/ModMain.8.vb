@@ -99,7 +99,7 @@ Partial Module ModMain
             ' A fresh ProjectInformation reset to the target system (MyU2 + 1) gives the linings
             ' the defaults of the new system, not the old one.
             Dim TEMPS1 As New ProjectInformation
-            TEMPS1.ResetProjectInfo(MyU2 + 1)
+            ResetProjectInfo(TEMPS1, MyU2 + 1)
 
             Dim I As Integer
 
@@ -160,7 +160,7 @@ Partial Module ModMain
 
         Try
             ' Only the first cost entry is converted.
-            P3.DEEP_COST(0).ModifyUnits_Cost_Data(DoRound, UNC, MyU2 + 1)
+            ModifyUnits_Cost_Data(P3.DEEP_COST(0), DoRound, UNC, MyU2 + 1)
         Catch ex As Exception
         End Try
 
@@ -666,8 +666,8 @@ Partial Module ModMain
             ' value of ProjectInfo, so the two agree from here on.
             ModifyUnits_ProjectInfo(DS(J).MyInfo, UNC, DoRound)
             ModifyUnits_ProjectInfo(DS(J).ProjectInfo, UNC, DoRound)
-            DS(J).MyInfo.ResetProjectInfo(DS(J).MyInfo.UnitSystem)
-            DS(J).ProjectInfo.ResetProjectInfo(DS(J).MyInfo.UnitSystem)
+            ResetProjectInfo(DS(J).MyInfo, DS(J).MyInfo.UnitSystem)
+            ResetProjectInfo(DS(J).ProjectInfo, DS(J).MyInfo.UnitSystem)
             DS(J).MyInfo = DS(J).ProjectInfo
 
 
@@ -784,7 +784,7 @@ Partial Module ModMain
         End Try
         ' GeneralInfo is taken from section 0 and then reset to the target system.
         P3.GeneralInfo = DS(0).ProjectInfo
-        P3.GeneralInfo.ResetProjectInfo(MyU2 + 1)
+        ResetProjectInfo(P3.GeneralInfo, MyU2 + 1)
 
         '*******************************************************************************
         'call out each units gravity constant and density of water

@@ -36,4 +36,53 @@ Public MustInherit Class ParentSection
     Public MustOverride Sub DrawSide(ByRef illustration As PictureBox, ByRef graphics As Graphics, ByRef mybuffer As BufferedGraphics, ByVal Lall As Single, ByVal DL As Single, ByVal Li As Single,
                                      ByVal scaleX As Single, ByVal scaleY As Single, ByVal pointofAxis As Single, Optional ByVal isNonPrismatic As Boolean = False, Optional ByVal previousSectionId As Integer = 0)
 End Class
+Partial Module MOD_ConcreteSections
+    ' Steel beams placed in the section and user reinforcement layers, in the same XML form as
+    ' the concrete sections use (the layer reading and writing is theirs); used by the pile
+    ' sections, the prestress parameters and the linings.
+    Private LayerXmlSection As MOD_ConcreteSections.ConcreteSection
+    Private Function LayerXml() As MOD_ConcreteSections.ConcreteSection
+        If LayerXmlSection Is Nothing Then LayerXmlSection = New MOD_ConcreteSections.ConcreteSection
+        Return LayerXmlSection
+    End Function
+    ''' <summary>Perimeter of a steel beam's outline: pi·D for pipes, 2·(D + b) for tubes, bars and plates, the flange-and-web outline for I and channel shapes.</summary>
+    Public Function steelBeamPerimeter(ByVal BM As MOD_SteelBeams.SteelBeam) As Double
+        Select Case BM.Type
+            Case MOD_SteelBeams.SteelBeam_Type_Pipe, MOD_SteelBeams.SteelBeam_Type_SolidPipe
+                Return Math.PI * BM.D
+            Case MOD_SteelBeams.SteelBeam_Type_HS, MOD_SteelBeams.SteelBeam_Type_SolidRect
+                Return 2 * (BM.D + If(BM.bf > 0, BM.bf, BM.D))
+            Case Else
+                Return 2 * BM.D + 4 * BM.bf - 2 * BM.tw
+        End Select
+    End Function
+    Public Function copyPositionedSteelBeam(ByVal P As MOD_ConcreteSections.PositionedSteelBeam) As MOD_ConcreteSections.PositionedSteelBeam
+        Return New MOD_ConcreteSections.PositionedSteelBeam With {.BM = P.BM, .x = P.x, .y = P.y, .IsInternal = P.IsInternal}
+    End Function
+    Public Sub WriteReinforcementLayerXML(ByRef x As System.Xml.XmlWriter, ByRef id As String, ByRef RL As MOD_ConcreteSections.ReinforcementLayer)
+        LayerXml.WriteReinforcementLayerToXML(x, id, RL)
+    End Sub
+    Public Sub ReadReinforcementLayerXML(ByRef xL As System.Xml.XmlNode, ByRef RL As MOD_ConcreteSections.ReinforcementLayer)
+        LayerXml.ReadReinforcementLayerXML(xL, RL)
+    End Sub
+    Public Sub WritePositionedSteelBeamXML(ByRef SBM As MOD_ConcreteSections.PositionedSteelBeam, ByRef x As System.Xml.XmlWriter, ByRef id As String)
+        x.WriteStartElement("PositionedSteelBeam")
+        x.WriteAttributeString("id", id)
+        x.WriteElementString("x", CStr(SBM.x))
+        x.WriteElementString("y", CStr(SBM.y))
+        x.WriteElementString("IsInternal", CStr(SBM.IsInternal))
+        MOD_SteelBeams.WriteSteelBeamToXML(SBM.BM, x, "SteelBeam", "SteelBeamSection")
+        x.WriteEndElement()
+    End Sub
+    Public Sub ReadPositionedSteelBeamXML(ByRef SBM As MOD_ConcreteSections.PositionedSteelBeam, ByRef x1 As System.Xml.XmlNode)
+        For Each x2 As System.Xml.XmlNode In x1.ChildNodes
+            Select Case x2.LocalName
+                Case "x" : SBM.x = CDbl(x2.InnerText)
+                Case "y" : SBM.y = CDbl(x2.InnerText)
+                Case "IsInternal" : SBM.IsInternal = CBool(x2.InnerText)
+                Case "SteelBeamSection" : MOD_SteelBeams.ReadSteelBeamFromXML(SBM.BM, x2)
+            End Select
+        Next
+    End Sub
+End Module
 End Namespace

@@ -132,4 +132,128 @@ Public Class ConcreteRec
         PrintLine(1, "element forceBeamColumn " & id & " " & nodei & " " & nodej & " " & 4 & " " & sectionid & " 1")
     End Sub
 End Class
+''' <summary>
+''' The rectangular pile cap of a pile group: Lx by Ly, thickness h, at elevation zc, centred on
+''' xcenter (grown to hold every pile head xc, yc). For the OpenSees script it is a grid of
+''' ShellMITC4 elements through the pile heads (nodes from 1000001, section 9000001) carrying the
+''' cap loads; for the FE model it becomes an FEslab3D with the same loads and nodes at the heads.
+''' Each load: horizontal Px and Py, vertical pressure qz, vertical force Pz, moment M + dM about y,
+''' acting at (x, y).
+''' </summary>
+Public Class PilegroupSlab
+    Public h, E, v, Lx, Ly As Double
+    Public xcenter As Double
+    Public zc As Double
+    Public xc As New List(Of Single)
+    Public yc As New List(Of Single)
+    Public gx As New List(Of Double)
+    Public gy As New List(Of Double)
+    Public Loads As New List(Of Double())
+    Public Const FirstNode As Integer = 1000001
+    Public Const SectionTag As Integer = 9000001
+
+    Public Sub modify(h, E, v, Lx, Ly, xc, yc)
+        Me.h = h : Me.E = E : Me.v = v : Me.Lx = Lx : Me.Ly = Ly
+        Me.xc = New List(Of Single)(CType(xc, IEnumerable(Of Single)))
+        Me.yc = New List(Of Single)(CType(yc, IEnumerable(Of Single)))
+        gx.Clear() : gy.Clear()
+    End Sub
+    Public Sub addSlabLoad(Px As Double, qz As Double, Pz As Double, Py As Double, M As Double, dM As Double, x As Double, y As Double)
+        Loads.Add({Px, qz, Pz, Py, M, dM, x, y})
+    End Sub
+    Private Sub Bounds(ByRef x0 As Double, ByRef x1 As Double, ByRef y0 As Double, ByRef y1 As Double)
+        x0 = xcenter - Lx / 2 : x1 = xcenter + Lx / 2 : y0 = -Ly / 2 : y1 = Ly / 2
+        For i = 0 To xc.Count - 1
+            x0 = Math.Min(x0, xc(i)) : x1 = Math.Max(x1, xc(i))
+            y0 = Math.Min(y0, yc(i)) : y1 = Math.Max(y1, yc(i))
+        Next
+    End Sub
+    ''' <summary>Grid lines: the cap edges, every pile head and points between, no gap wider than a quarter of the side.</summary>
+    Public Sub createSlab()
+        Dim x0, x1, y0, y1 As Double
+        Bounds(x0, x1, y0, y1)
+        gx = GridLines(x0, x1, xc)
+        gy = GridLines(y0, y1, yc)
+    End Sub
+    Public Shared Function GridLines(a As Double, b As Double, pts As List(Of Single)) As List(Of Double)
+        Dim L As New List(Of Double) From {a, b}
+        For Each p In pts : L.Add(Math.Round(CDbl(p), 6)) : Next
+        L = L.Distinct.OrderBy(Function(q) q).ToList
+        Dim dmax As Double = Math.Max((b - a) / 4, 0.000001)
+        Dim R As New List(Of Double) From {L(0)}
+        For i = 1 To L.Count - 1
+            Dim n As Integer = CInt(Math.Ceiling((L(i) - L(i - 1)) / dmax - 0.000001))
+            For k = 1 To n : R.Add(L(i - 1) + (L(i) - L(i - 1)) * k / n) : Next
+        Next
+        Return R
+    End Function
+    Private Function NodeId(ix As Integer, iy As Integer) As Integer
+        Return FirstNode + iy * gx.Count + ix
+    End Function
+    ''' <summary>The grid node nearest to (x, y).</summary>
+    Public Function getNode(x As Double, y As Double) As Integer
+        If gx.Count = 0 Then createSlab()
+        Dim ix = Enumerable.Range(0, gx.Count).OrderBy(Function(i) Math.Abs(gx(i) - x)).First
+        Dim iy = Enumerable.Range(0, gy.Count).OrderBy(Function(i) Math.Abs(gy(i) - y)).First
+        Return NodeId(ix, iy)
+    End Function
+    ''' <summary>Writes the cap's nodes, section and shells to file 1; returns the grid divisions, the cap width and option 0.</summary>
+    Public Sub ModelTCL(ByRef MeshLoX As Integer, ByRef MeshLoY As Integer, ByRef LengthY As Integer, ByRef Options As Integer)
+        If gx.Count = 0 Then createSlab()
+        For iy = 0 To gy.Count - 1
+            For ix = 0 To gx.Count - 1
+                PrintLine(1, "node " & NodeId(ix, iy) & " " & gx(ix) & " " & gy(iy) & " " & zc)
+            Next
+        Next
+        PrintLine(1, "section ElasticMembranePlateSection " & SectionTag & " " & E & " " & v & " " & h & " 0")
+        Dim ele As Integer = FirstNode
+        For iy = 0 To gy.Count - 2
+            For ix = 0 To gx.Count - 2
+                PrintLine(1, "element ShellMITC4 " & ele & " " & NodeId(ix, iy) & " " & NodeId(ix + 1, iy) & " " & NodeId(ix + 1, iy + 1) & " " & NodeId(ix, iy + 1) & " " & SectionTag)
+                ele += 1
+            Next
+        Next
+        MeshLoX = gx.Count - 1
+        MeshLoY = gy.Count - 1
+        LengthY = Ly
+        Options = 0
+    End Sub
+    ''' <summary>Point loads at the node nearest each load; the pressure as nodal forces over each node's tributary area.</summary>
+    Public Sub LoadTCL()
+        If gx.Count = 0 Then createSlab()
+        For Each l In Loads
+            PrintLine(1, "load " & getNode(l(6), l(7)) & " " & l(0) & " " & l(3) & " " & l(2) & " 0 " & (l(4) + l(5)) & " 0")
+            If l(1) <> 0 Then
+                For iy = 0 To gy.Count - 1
+                    For ix = 0 To gx.Count - 1
+                        Dim ax = (gx(Math.Min(ix + 1, gx.Count - 1)) - gx(Math.Max(ix - 1, 0))) / 2
+                        Dim ay = (gy(Math.Min(iy + 1, gy.Count - 1)) - gy(Math.Max(iy - 1, 0))) / 2
+                        PrintLine(1, "load " & NodeId(ix, iy) & " 0 0 " & l(1) * ax * ay & " 0 0 0")
+                    Next
+                Next
+            End If
+        Next
+    End Sub
+    Public Sub RecordTCL()
+        If gx.Count = 0 Then createSlab()
+        PrintLine(1, "recorder Node -file slabDisp.out -time -nodeRange " & FirstNode & " " & NodeId(gx.Count - 1, gy.Count - 1) & " -dof 1 2 3 4 5 6 disp")
+    End Sub
+    ''' <summary>The cap as a shell of the FE model, with its loads and a node at every pile head.</summary>
+    Public Function getFEslab(tag As String, isActive() As Boolean) As FEslab3D
+        Dim x0, x1, y0, y1 As Double
+        Bounds(x0, x1, y0, y1)
+        Dim per As New List(Of FEnode3D) From {New FEnode3D(0, x0, y0, zc, 6), New FEnode3D(0, x1, y0, zc, 6), New FEnode3D(0, x1, y1, zc, 6), New FEnode3D(0, x0, y1, zc, 6)}
+        Dim s As New FEslab3D(tag, per, h, E, v, 0, Math.Min(x1 - x0, y1 - y0) / 4, isActive, False, {1.0, 0, 0}, {0, 1.0, 0})
+        For i = 0 To xc.Count - 1
+            s.EmbeddedPoints.Add({CDbl(xc(i)), CDbl(yc(i)), zc})
+        Next
+        Dim n As Integer = isActive.Length
+        Dim A = Function(val As Double) Enumerable.Repeat(val, n).ToArray
+        For Each l In Loads
+            s.AddPointLoad(New FEpointload3D(l(6), l(7), zc, A(l(0)), A(l(3)), A(l(2)), A(0), A(l(4) + l(5)), A(0), isActive))
+            If l(1) <> 0 Then s.AddAreaLoad(New FEslabAreaload3D(per, A(0), A(0), A(l(1)), A(0), A(0), A(0), isActive, s.meshTriangles, s.MeshRefinement))
+        Next
+        Return s
+    End Function
+End Class
 End Namespace

@@ -21,13 +21,13 @@ Namespace DEEPEX2014
                 Try
                     XRB.addLine(SECTION_TITLE_LEFT, lstr(3200) & MyW.Name, Reports.SubReport.SECTION_TITLE_FONT)
                     XRB.addSpace(1)
-                    If MyW.Auto_Angle Then XRB.addLines(, lstr(3201), Reports.SubReport.SECTION_TEXT_FONT)
+                    If MyW.Auto_Angle Then XRB.addLines(0, lstr(3201), Reports.SubReport.SECTION_TEXT_FONT)
                     Dim Image As New Bitmap(200, 200, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
                     Dim G As Graphics = Graphics.FromImage(Image)
                     Select Case MyW.Type
                         Case 0 'beam
-                            If MyW.UseMultipleBeams Then XRB.addLines(, lstr(3202) & MyW.nBeams & lstr(3203) & Math.Round(MyW.Cclear, Project3D.GeneralInfo.RoundDX) & " " & Project3D.GeneralInfo.UnitD, Reports.SubReport.SECTION_TEXT_FONT)
-                            If MyW.BM.Type = 3 Then XRB.addLines(, lstr(3204), Reports.SubReport.SECTION_TEXT_FONT)
+                            If MyW.UseMultipleBeams Then XRB.addLines(0, lstr(3202) & MyW.nBeams & lstr(3203) & Math.Round(MyW.Cclear, Project3D.GeneralInfo.RoundDX) & " " & Project3D.GeneralInfo.UnitD, Reports.SubReport.SECTION_TEXT_FONT)
+                            If MyW.BM.Type = 3 Then XRB.addLines(0, lstr(3204), Reports.SubReport.SECTION_TEXT_FONT)
                             Dim w() As Integer = {45, 62, 35, 35, 30, 30, 35, 35, 35, 35, 35, 35, 35, 35, 35, 30, 30, 35}
                             ' Row 0 holds the headers, row 1 the units and row 2 the values. The
                             ' 18 columns must match the 18 widths in w.
@@ -49,7 +49,7 @@ Namespace DEEPEX2014
                             XRB.addTable(0, w, st, BorderSide.All, SECTION_TEXT_FONT, 2)
                         Case 1 'slab
                             Dim headerLine1 As XRLabel = XRB.addLine(SECTION_TITLE_LEFT, 600, ReportContent.getBlock("Slabs", "title"), Reports.SubReport.SECTION_TITLE_FONT)
-                            headerLine1.Borders = BorderSide.Bottom : headerLine1.BorderWidth = 2 : XRB.addSpace(4) : XRB.addLines(, ReportContent.getBlock("Slabs", "text"), Reports.SubReport.SECTION_TEXT_FONT)
+                            headerLine1.Borders = BorderSide.Bottom : headerLine1.BorderWidth = 2 : XRB.addSpace(4) : XRB.addLines(0, ReportContent.getBlock("Slabs", "text"), Reports.SubReport.SECTION_TEXT_FONT)
                             Dim w() As Integer = {50, 40, 40, 40, 40, 40, 40, 80, 80, 40, 40, 40}
                             ' Twelve columns here, matching the twelve widths in w.
                             Dim st(11, 2) As String
@@ -67,7 +67,7 @@ Namespace DEEPEX2014
                             st(10, n + 2) = Math.Round(MyW.SL.Sh, 1).ToString
                             st(11, n + 2) = Math.Round(MyW.SL.Sv, 1).ToString
                             XRB.addTable(0, w, st, BorderSide.All, SECTION_TEXT_FONT, 2)
-                            XRB.addLines(, ReportContent.getBlock("Slabs", "legend"), Reports.SubReport.SECTION_TEXT_FONT)
+                            XRB.addLines(0, ReportContent.getBlock("Slabs", "legend"), Reports.SubReport.SECTION_TEXT_FONT)
                     End Select
                     Dim Pen As New Pen(Color.Black, 1)
                     Dim WB As New WaleBeam
@@ -136,13 +136,13 @@ Namespace DEEPEX2014
                     If DS.WaleBeams.Count = 0 Then Return Nothing
                     XRB.addPageBreak()
                     Dim headerLine1 As XRLabel = XRB.addLine(SECTION_TITLE_LEFT, 600, ReportContent.getBlock("WaleBeams", "title"), Reports.SubReport.SECTION_TITLE_FONT)
-                    headerLine1.Borders = BorderSide.Bottom : headerLine1.BorderWidth = 2 : XRB.addSpace(4) : XRB.addLines(, ReportContent.getBlock("WaleBeams", "text"), Reports.SubReport.SECTION_TEXT_FONT)
+                    headerLine1.Borders = BorderSide.Bottom : headerLine1.BorderWidth = 2 : XRB.addSpace(4) : XRB.addLines(0, ReportContent.getBlock("WaleBeams", "text"), Reports.SubReport.SECTION_TEXT_FONT)
                     For i As Integer = 0 To DS.WaleBeams.Count - 1
                         XRB.addSubreport(, WaleBeamReport(DS.WaleBeams(i), DS))
                         ' The break after the last beam puts the legend on a page of its own.
                         XRB.addSpace(8) : XRB.addPageBreak()
                     Next
-                    XRB.addLines(, ReportContent.getBlock("WaleBeams", "legend"), Reports.SubReport.SECTION_TEXT_FONT)
+                    XRB.addLines(0, ReportContent.getBlock("WaleBeams", "legend"), Reports.SubReport.SECTION_TEXT_FONT)
                     Return XRB.getReport
                 Catch ex As Exception
                     Return Nothing

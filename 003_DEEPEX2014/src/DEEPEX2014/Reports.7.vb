@@ -47,7 +47,7 @@ Partial Module Reports
                 tempStr = Reports.ReportContent.getBlock(title, "title")
                 With xDoc
                     ' The title line is underlined with a bottom border of width 2.
-                    label = xDoc.addLine(Reports.SECTION_TITLE_LEFT, 600, tempStr, Reports.SECTION_TITLE_FONT)
+                    label = xDoc.addLine(Reports.SubReport.SECTION_TITLE_LEFT, 600, tempStr, Reports.SubReport.SECTION_TITLE_FONT)
                     label.Borders = CType(DevExpress.XtraPrinting.BorderSide.Bottom, DevExpress.XtraPrinting.BorderSide)
                     label.BorderWidth = 2
                 End With
@@ -56,7 +56,7 @@ Partial Module Reports
                 xDoc.addSpace(4)
 
                 'text
-                xDoc.addLines(0, Reports.ReportContent.getBlock(title, "text"), Reports.SECTION_TEXT_FONT)
+                xDoc.addLines(0, Reports.ReportContent.getBlock(title, "text"), Reports.SubReport.SECTION_TEXT_FONT)
 
                 ' Each builder call refills testArray, and the same array is reused for every
                 ' table. A block must therefore fill it again before touching it.

@@ -170,7 +170,7 @@ Partial Module Reports
                         End If
                     End If
 
-                    If (MyDesignSection.Staging(0).S(I).IncludeInReport()) Then
+                    If (MyDesignSection.Staging(0).S(I).IncludeInReport) Then
                         Dim bm As New Bitmap(w, h)
                         ' SetResolution changes only the stored DPI, not the pixel count. 1725
                         ' pixels at 274 dpi is about 6.3 inches, and 1875 pixels at 225 dpi about
@@ -397,7 +397,7 @@ Partial Module Reports
                     kw_w = kw_w * xFactor
                     kw_h = kw_h * xFactor
 
-                    If (MyDesignSection.Staging(0).S(I).IncludeInReport()) Then
+                    If (MyDesignSection.Staging(0).S(I).IncludeInReport) Then
                         Dim bm As New Bitmap(w, h)
                         Dim g As Graphics = Graphics.FromImage(bm)
                         g.Clear(Drawing.Color.White)

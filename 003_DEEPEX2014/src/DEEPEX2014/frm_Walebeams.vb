@@ -6,7 +6,7 @@ Partial Public Class frm_Walebeam
     ''' <summary>
     ''' This is a per-instance field that starts False for every new form.
     ''' </summary>
-    Dim getvals As Boolean = False
+    Public getvals As Boolean = False
     ''' <summary>
     ''' Both arguments are ByRef, so any reassignment of xDoc or node by this constructor would
     ''' replace the caller's own variables, not just local copies.

@@ -159,7 +159,7 @@ Partial Public Class systematicFEMmodel3D
         Next
         If MyRes.IsActive(MyN) Then
             kk = -1
-            Dim conv As Double = project.GeneralInfo.ConvLD()
+            Dim conv As Double = project.GeneralInfo.ConvLD
 
             For k = myIND0 To myIND1 Step myINC
                 kk += 1

@@ -371,8 +371,8 @@ Partial Public Class systematicFEMmodel3D
                                         ES = kSoil
                                     End If
                                     Dim EV As Double = ecrit
-                                    ' Convert lowers the third spring value from 90000000 to 0.1.
-                                    If slb.VerticalConnection = MOD_Slabs3D.Slab3D.ConnectionType.Convert Then
+                                    ' A vertically free slab lowers the third spring value from 90000000 to 0.1.
+                                    If slb.VerticalConnection = MOD_Slabs3D.Slab3D.VerticalConnectionfree Then
                                         EV = rcrit
                                     End If
                                     ' A segment qualifies only if the slab centre lies between its
@@ -401,7 +401,7 @@ Partial Public Class systematicFEMmodel3D
                                         ES = kSoil
                                     End If
                                     Dim EV As Double = ecrit
-                                    If slb.VerticalConnection = MOD_Slabs3D.Slab3D.ConnectionType.Convert Then
+                                    If slb.VerticalConnection = MOD_Slabs3D.Slab3D.VerticalConnectionfree Then
                                         EV = rcrit
                                     End If
                                     slabs(isl).addSlabToSlabConnection(bs.TAG, 2, 90000000, 90000000, EV, ES, ES, ES)
@@ -425,7 +425,7 @@ Partial Public Class systematicFEMmodel3D
                                             ES = kSoil
                                         End If
                                         Dim EV As Double = ecrit
-                                        If slb.VerticalConnection = MOD_Slabs3D.Slab3D.ConnectionType.Convert Then
+                                        If slb.VerticalConnection = MOD_Slabs3D.Slab3D.VerticalConnectionfree Then
                                             EV = rcrit
                                         End If
                                         slabs(isl).addSlabToSlabConnection(ws.Tag, 2, 90000000, 90000000, EV, ES, ES, ES)

@@ -357,9 +357,9 @@ Public Class FRM_EditLineLoad
         Me.Hide()
     End Sub
     Private Sub UpdateMyUnits(ByVal MyI As MODprojectInfo.ProjectInformation)
-        Me.LAB_L1.Text = MyI.UnitL()
-        Me.LAB_FL1.Text = MyI.UnitF() & "/" & MyI.UnitL()
-        Me.LAB_FL2.Text = MyI.UnitF() & "/" & MyI.UnitL()
+        Me.LAB_L1.Text = MyI.UnitL
+        Me.LAB_FL1.Text = MyI.UnitF & "/" & MyI.UnitL
+        Me.LAB_FL2.Text = MyI.UnitF & "/" & MyI.UnitL
     End Sub
     ''' <summary>
     ''' Forces and elevation go to the chosen stages. The stage-independent fields and IsActive go

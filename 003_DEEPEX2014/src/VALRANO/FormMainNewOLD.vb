@@ -216,7 +216,7 @@ Canceled:
         Dim mySliceIndex As Integer = -1
         Try
             Dim MyString As String
-            If DS.Staging(0).S(iST).SlopeStabIsCalculated And DS.Staging(0).S(iST).IsCalculated() Then
+            If DS.Staging(0).S(iST).SlopeStabIsCalculated And DS.Staging(0).S(iST).IsCalculated Then
                 If DrawMyResults(SEL_ITEM_FE_SECTION) Or DrawMyResults(SEL_ITEM_FE_SECTION) Then
                     If Show_SliceResults Then
                         mySliceIndex = -1

@@ -557,7 +557,7 @@ Public Class MOD_AI_Chat_Client
         ElseIf contentToken.Type = JTokenType.Array Then
             Dim sb As New StringBuilder()
 
-            For Each part In contentToken
+            For Each part As JToken In contentToken
                 Dim partType = CStr(part("type"))
 
                 If Not part("text") Is Nothing AndAlso part("text").Type = JTokenType.String Then

@@ -251,7 +251,7 @@ Partial Module MOD_SegmentalLining
         ''' <summary>
         ''' This counter is separate from TunnelRing's. The first tag is TRINGTEMP_0.
         ''' </summary>
-        Shared CounterNextItem As Integer = -1
+        Public Shared CounterNextItem As Integer = -1
         Public Sub New(Optional ByVal SetTag As Boolean = False)
             If SetTag Then TAG = GetNextTag()
         End Sub

@@ -472,8 +472,8 @@ Partial Module MOD_SoilCodes
     ''' One switch drives both the reinforcement factors and UseSoilReinf_FS_GEO. Both groups either
     ''' take the listed values or are all reset to 1 together.
     ''' </summary>
-    Public Sub Set_MSE_DefaultParameters(ByRef s As SoilCodeCase, Optional ByVal UseSoilReinfFS As Boolean = False)
-        s.UseSoilReinf_FS = UseSoilReinfFS
+    Public Sub Set_MSE_DefaultParameters(ByRef s As SoilCodeCase, Optional ByVal IsAASHTO As Boolean = False)
+        s.UseSoilReinf_FS = IsAASHTO
         If s.UseSoilReinf_FS Then
             s.FS_SteelStrip_Static = 0.75
             s.FS_SteelStrip_Eq = 1

@@ -246,7 +246,7 @@ Partial Module MOD_WaleBeams
             Dim str As String
             Dim iCrit As Integer  'critical stage
             Dim FScrit As Double
-            iCrit = SP.ReturnCriticalStage(SP, FScrit) 'ensure that moment is created according to the FS   
+            iCrit = ReturnCriticalStage(SP, FScrit) 'ensure that moment is created according to the FS   
             Dim MyCheck As BeamLoad
             MyCheck.Mx = SP.M(iCrit)
             MyCheck.P = SP.Rnormal(iCrit)

@@ -213,9 +213,9 @@ Namespace DEEPEX2014.CalnotoCad
                 ' The label sits 0.3 text heights above the arrow tip.
                 Dim actionProducedText As New sTextType(ReactionNote, actionProducedLine.vertex(1).x, actionProducedLine.vertex(1).y + prj.settings.baseTxtHt * 0.3, prj.settings.baseTxtHt, 0, "0", "ByLayer") With {.alignment = textheight}
 
-                renderSupportReactions.addEntity(actionProducedLine, bDontAddtoEntityList:=False)
-                renderSupportReactions.addEntity(actionProducedPoly, bDontAddtoEntityList:=False)
-                renderSupportReactions.addEntity(actionProducedText, bDontAddtoEntityList:=False)
+                renderSupportReactions.addEntity(actionProducedLine)
+                renderSupportReactions.addEntity(actionProducedPoly)
+                renderSupportReactions.addEntity(actionProducedText)
 
             End If
 
@@ -249,9 +249,9 @@ Namespace DEEPEX2014.CalnotoCad
 
                 Dim actionProducedText As New sTextType(ReactionNote, actionProducedLine.vertex(1).x, actionProducedLine.vertex(1).y + prj.settings.baseTxtHt * 0.3, prj.settings.baseTxtHt, 0, "0", "ByLayer") With {.alignment = textheightEnd}
 
-                renderSupportReactions.addEntity(actionProducedLine, bDontAddtoEntityList:=False)
-                renderSupportReactions.addEntity(actionProducedPoly, bDontAddtoEntityList:=False)
-                renderSupportReactions.addEntity(actionProducedText, bDontAddtoEntityList:=False)
+                renderSupportReactions.addEntity(actionProducedLine)
+                renderSupportReactions.addEntity(actionProducedPoly)
+                renderSupportReactions.addEntity(actionProducedText)
             Else
 
             End If
@@ -1163,7 +1163,7 @@ Namespace DEEPEX2014.CalnotoCad
                 Dim longAxis2 As sVertexType = insPt3d.themA_deg(-90, Dpl / 2)
                 Dim connectorPltLine As slineType = New slineType(longAxis, longAxis2, layername, "ByLayer")
                 Dim thepl As sPolylineType = connectorPltLine.extrude(Tpl, False, False)
-                connectorBlock.addEntity(thepl, bDontAddtoEntityList:=False)
+                connectorBlock.addEntity(thepl)
 
                 Dim connectorCone As New sPolylineType(layername, "ByLayer")
                 connectorCone.addVertex(New sVertexType(Dconnect / 2, Tpl, 0))
@@ -1173,7 +1173,7 @@ Namespace DEEPEX2014.CalnotoCad
                 connectorCone.addVertex(New sVertexType(-Dconnect / 2, LconeBaseLength * 0.7, 0))
                 connectorCone.addVertex(New sVertexType(-Dconnect / 2, Tpl, 0))
                 connectorCone.closed = True
-                connectorBlock.addEntity(connectorCone, bDontAddtoEntityList:=False)
+                connectorBlock.addEntity(connectorCone)
 
             Else
                 'render the connector box symbols
@@ -1276,7 +1276,7 @@ Namespace DEEPEX2014.CalnotoCad
                     ' with bf 0.3 sit at ±0.15 and ±0.45.
                     If nbeams Mod 2 = 0 Then
                         ' no centreline beam - even number of beams
-                        For Linelength = 0 To nbeams - 2 Step 2
+                        For Linelength As Integer = 0 To nbeams - 2 Step 2
                             Dim LinearOffset As Double = bf / 2 + (bf * Linelength / 2) - (bfChannel * Linelength) / 2
                             Dim rotationPtA As sVertexType = New sVertexType(startX, startZ, 0).themA_deg(rotation + 90, -LinearOffset)
                             Dim rotationPtB As sVertexType = New sVertexType(startX, startZ, 0).themA_deg(rotation - 90, -LinearOffset)
@@ -1385,7 +1385,7 @@ Namespace DEEPEX2014.CalnotoCad
 
                     If nbeams Mod 2 = 0 Then
                         ' no centreline beam - even number of beams
-                        For Linelength = 0 To nbeams - 2 Step 2
+                        For Linelength As Integer = 0 To nbeams - 2 Step 2
                             Dim LinearOffset As Double = bf / 2 + (bf * Linelength / 2) - (bfChannel * Linelength) / 2
                             Dim rotationPtA As sVertexType = New sVertexType(startX, startZ, 0).themA_deg(rotation + 90, -LinearOffset)
                             Dim rotationPtB As sVertexType = New sVertexType(startX, startZ, 0).themA_deg(rotation - 90, -LinearOffset)

@@ -127,7 +127,7 @@ Namespace DEEPEX2014.CalnotoCad
             If displayWallIndex Then tbl.addRow(String.Format("Wall Section #{0:0}", index + 1))
 
             If prj.settings.settingsWallViewShowExtraWallInfo Then
-                For Each str In strArr
+                For Each str As String In strArr
                     tbl.addRow(str)
                 Next
             End If

@@ -48,7 +48,7 @@ Public Class sTable
     ''' Column widths are sized from the first row's length, so later rows are expected to have at
     ''' most that many cells.
     ''' </summary>
-    Friend Sub addRow(stringArray As String())
+    Friend Sub addRow(ByVal ParamArray stringArray As String())
         tableContents.Add(stringArray)
     End Sub
 

@@ -282,7 +282,7 @@ Friend Class wallDiagram
     ''' swaps which end is the minimum.
     ''' </summary>
     Friend Sub scaleValues(ByVal scale As Double)
-        For Each e In valuesList
+        For Each e As diagramElement In valuesList
             e.value = scale * e.value
             e.valueDown = scale * e.valueDown
         Next

@@ -51,6 +51,11 @@ Public Class CorrelationValuePicker
         GraphControl.GraphPane.XAxis.Title.Text = ""
         GraphControl.GraphPane.YAxis.Title.Text = ""
     End Sub
+    ''' <summary>A picker with its graph and axis titles set.</summary>
+    Public Sub New(ByVal title As String, ByVal xTitle As String, ByVal yTitle As String)
+        Me.New()
+        GraphTitle = title : XAxisTitle = xTitle : YAxisTitle = yTitle
+    End Sub
 
     Public Property GraphTitle As String
         Get
