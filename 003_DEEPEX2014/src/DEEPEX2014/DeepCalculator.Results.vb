@@ -277,7 +277,7 @@ Partial Module MOD_DeepCalculator
             For Each SW As PerimeterWall In F.SideWalls
                 For Each WRes As WallResults In SW.RES
                     Dim pl As New NODE(False)
-                    pl = WRes.CalculateTotalForceXY(MyN)
+                    pl = WRes.CalculateTotalForceXY(MyN, 0)
                     GetTotalSideWallLoad.X += pl.X
                     GetTotalSideWallLoad.Y += pl.Y
                 Next

@@ -13,7 +13,7 @@ Partial Module MOD_DeepCalculator
     ''' </summary>
     Public Sub FEM_Solution_WallAsLagging(ByVal MyN As Integer, ByRef MyWBASE As WallResults, ByRef MyST As Stage, ByRef MySP As List(Of Support), ByRef MyGWT As GroundWaterStageData, ByRef MyB As Boring, ByVal DR_Side As Integer, ByVal RS_Side As Integer, ByRef MyU As Integer, ByVal Windex As Integer, ByRef DS As DesignSection, ByRef TempUserCode As General_SoilCode, ByRef SoilCase1 As Integer, ByRef UseStandardFactorB As Boolean, ByRef StandardFactor As Double, ByRef EchoString As String, ByRef MySpaceS As String, ByRef OptRecordXML As Boolean, ByRef MyXML As MyXML_Result, ByVal FSeffectActions As Double, ByRef Winst As WallInstance, ByVal OptPassDX As Boolean)
         Dim MyWALL As New WallResults
-        MyWBASE.CopyTo(MyWALL)
+        MyWBASE.CopyTo(MyWALL, True, True, True, True)
         Dim SupCount As Integer = -1, i As Integer, j As Integer, k As Integer, LL As Integer, UL As Integer, Ul2 As Integer, j_max As Double
         Dim ELM As Double
         Dim LogString As String = ""

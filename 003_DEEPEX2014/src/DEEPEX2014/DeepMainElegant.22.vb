@@ -87,7 +87,7 @@ Partial Public Class DeepMainElegant
         Dim nb As Integer
         Try
             ' BoringIndex counts from 1 and the list from 0, e.g. boring 3 selects item 2.
-            nb = Project3D.DesignSections(nDesignSection).BoringIndex() - 1
+            nb = Project3D.DesignSections(nDesignSection).BoringIndex - 1
             Update_BoringListElegant(Me.ListBoringDS, Project3D.Borings)
             Me.ListBoringDS.SelectedIndex = nb
         Catch ex As Exception

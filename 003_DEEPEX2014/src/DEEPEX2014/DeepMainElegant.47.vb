@@ -30,34 +30,34 @@ Partial Public Class DeepMainElegant
             ds = nDesignSection
             ' The flags are written on the parent design section, but the current stage number is
             ' read from the selected section (nDesignSection).
-            ds = GetMyDSparent(DesignSections, ds)
-            nparend = DesignSections(nDesignSection).StageCur
+            ds = GetMyDSparent(Project3D.DesignSections, ds)
+            nparend = Project3D.DesignSections(nDesignSection).StageCur
             i = 0
             Dim tt As String
             Dim cp As String = lstr(5000)
             tt = lstr(5201) + vbCrLf
             tt = tt + lstr(5092)
             ires = MsgBox(tt, MsgBoxStyle.YesNo, cp)
-            ia = DesignSections(nDesignSection).StageCur
+            ia = Project3D.DesignSections(nDesignSection).StageCur
             ' With ia = ib the loop below runs once, on the current stage only.
             ib = ia
             If ires = vbYes Then
                 ia = 0
-                ib = DesignSections(ds).GetNumberOfStages()
+                ib = Project3D.DesignSections(ds).GetNumberOfStages()
             End If
             ' If an exception stops the loop partway, the stages already visited keep the new
             ' value and the rest keep the old one.
             Try
                 For i = ia To ib
                     'per tutti gli stages
-                    If DesignSections(ds).GetNumberOfWalls > 0 Then
+                    If Project3D.DesignSections(ds).GetNumberOfWalls > 0 Then
                         'estende il comando a tutte le paratie
-                        DesignSections(ds).Staging(0).S(i).UseLongTermConditions = CHK_UseLongTerm.Checked
+                        Project3D.DesignSections(ds).Staging(0).S(i).UseLongTermConditions = CHK_UseLongTerm.Checked
                         ' When walls exist, both staging entries 0 and 1 get the same flag.
                         ' Otherwise only entry 0 is touched.
-                        DesignSections(ds).Staging(1).S(i).UseLongTermConditions = CHK_UseLongTerm.Checked
+                        Project3D.DesignSections(ds).Staging(1).S(i).UseLongTermConditions = CHK_UseLongTerm.Checked
                     Else
-                        DesignSections(ds).Staging(0).S(i).UseLongTermConditions = CHK_UseLongTerm.Checked
+                        Project3D.DesignSections(ds).Staging(0).S(i).UseLongTermConditions = CHK_UseLongTerm.Checked
                     End If
                 Next
             Catch ex As Exception
@@ -68,7 +68,7 @@ Partial Public Class DeepMainElegant
         End Try
         ' Runs even if the updates above failed, so links and views are refreshed for whatever was
         ' actually changed.
-        ExamineAllLinks(ds, DesignSections)
+        ExamineAllLinks(ds, Project3D.DesignSections)
         refreshViews()
         MyBase.Invalidate()
     End Sub
@@ -112,7 +112,7 @@ Partial Public Class DeepMainElegant
         Dim bb As Boolean, ires As Integer
         Dim dd As Boolean, t As String
         Dim nparend As Integer = ModMain.nDesignSection
-        nparend = GetMyDSparent(DesignSections, nparend)
+        nparend = GetMyDSparent(Project3D.DesignSections, nparend)
         '(message cannot be made batable because states are continuously changing in time)
 
         '(values here are those stored as the active parameters in deepex I/O)
@@ -123,15 +123,15 @@ Partial Public Class DeepMainElegant
             bb = TOG_OptimizeWedge.Pressed
             ires = MsgBox(t, 4, lstr(5000))
             If ires = vbYes Then dd = True Else dd = False
-            Dim nst As Integer = DesignSections(nDesignSection).StageCur
+            Dim nst As Integer = Project3D.DesignSections(nDesignSection).StageCur
             ' Command 32 belongs to this toggle. Ka shares 33 and Kp shares 34 with their
             ' second-wall versions.
             Dim idstage = 32
-            Update_Calc_CommandNewDS(DesignSections(nparend), nst, idstage, bb, 0, dd, False, 0, 0)
+            Update_Calc_CommandNewDS(Project3D.DesignSections(nparend), nst, idstage, bb, 0, dd, False, 0, 0)
         Catch ex As Exception
 
         End Try
-        ExamineAllLinks(nparend, DesignSections)
+        ExamineAllLinks(nparend, Project3D.DesignSections)
         refreshViews()
         MyBase.Invalidate()
     End Sub
@@ -145,7 +145,7 @@ Partial Public Class DeepMainElegant
         Dim bb As Boolean, ires As Integer
         Dim dd As Boolean, t As String
         Dim nparend As Integer = ModMain.nDesignSection
-        nparend = GetMyDSparent(DesignSections, nparend)
+        nparend = GetMyDSparent(Project3D.DesignSections, nparend)
         'message cannot be made batable because states are continuously changing in time
         '(values here are those stored as the active parameters in deepex I/O)
         t = lstr(5123) + vbCrLf
@@ -153,13 +153,13 @@ Partial Public Class DeepMainElegant
             bb = TOG_KaC1.Pressed
             ires = MsgBox(t, 4, lstr(5124))
             If ires = vbYes Then dd = True Else dd = False
-            Dim nst As Integer = DesignSections(nDesignSection).StageCur
+            Dim nst As Integer = Project3D.DesignSections(nDesignSection).StageCur
             Dim idstage = 33
-            Update_Calc_CommandNewDS(DesignSections(nparend), nst, idstage, bb, 0, dd, False, 0, 0)
+            Update_Calc_CommandNewDS(Project3D.DesignSections(nparend), nst, idstage, bb, 0, dd, False, 0, 0)
         Catch ex As Exception
 
         End Try
-        ExamineAllLinks(nparend, DesignSections)
+        ExamineAllLinks(nparend, Project3D.DesignSections)
         refreshViews()
         MyBase.Invalidate()
     End Sub
@@ -172,7 +172,7 @@ Partial Public Class DeepMainElegant
         Dim bb As Boolean, ires As Integer
         Dim dd As Boolean, t As String
         Dim nparend As Integer = ModMain.nDesignSection
-        nparend = GetMyDSparent(DesignSections, nparend)
+        nparend = GetMyDSparent(Project3D.DesignSections, nparend)
         'message cannot be made batable because states are continuously changing in time
         '(values here are those stored as the active parameters in deepex I/O)
         t = lstr(5123) + vbCrLf
@@ -180,13 +180,13 @@ Partial Public Class DeepMainElegant
             bb = TOG_KpC1.Pressed
             ires = MsgBox(t, 4, lstr(5124))
             If ires = vbYes Then dd = True Else dd = False
-            Dim nst As Integer = DesignSections(nDesignSection).StageCur
+            Dim nst As Integer = Project3D.DesignSections(nDesignSection).StageCur
             Dim idstage = 34
-            Update_Calc_CommandNewDS(DesignSections(nparend), nst, idstage, bb, 0, dd, False, 0, 0)
+            Update_Calc_CommandNewDS(Project3D.DesignSections(nparend), nst, idstage, bb, 0, dd, False, 0, 0)
         Catch ex As Exception
 
         End Try
-        ExamineAllLinks(nparend, DesignSections)
+        ExamineAllLinks(nparend, Project3D.DesignSections)
         refreshViews()
         MyBase.Invalidate()
     End Sub
@@ -196,7 +196,7 @@ Partial Public Class DeepMainElegant
         Dim bb As Boolean, ires As Integer, WallList As List(Of Integer)
         Dim dd As Boolean, t As String
         Dim nparend As Integer = ModMain.nDesignSection
-        nparend = GetMyDSparent(DesignSections, nparend)
+        nparend = GetMyDSparent(Project3D.DesignSections, nparend)
         'message cannot be made batable because states are continuously changing in time
         '(values here are those stored as the active parameters in deepex I/O)
         t = lstr(5123) + vbCrLf
@@ -204,16 +204,16 @@ Partial Public Class DeepMainElegant
             bb = TOG_KaC2.Pressed
             ires = MsgBox(t, 4, lstr(5124))
             If ires = vbYes Then dd = True Else dd = False
-            Dim nst As Integer = DesignSections(nDesignSection).StageCur
+            Dim nst As Integer = Project3D.DesignSections(nDesignSection).StageCur
             'WALL #2
             WallList = GenerateWallListForSecondWall()
             Dim idstage = 33
             ' The same id 33 as TOG_KaC1. Only the wall list tells the two apart.
-            Update_Calc_CommandNewDS(DesignSections(nparend), nst, idstage, bb, 0, dd, False, WallList, 0)
+            Update_Calc_CommandNewDS(Project3D.DesignSections(nparend), nst, idstage, bb, 0, dd, False, WallList, 0)
         Catch ex As Exception
 
         End Try
-        ExamineAllLinks(nparend, DesignSections)
+        ExamineAllLinks(nparend, Project3D.DesignSections)
         refreshViews()
         MyBase.Invalidate()
     End Sub
@@ -246,7 +246,7 @@ Partial Public Class DeepMainElegant
         Dim bb As Boolean, ires As Integer, WallList As List(Of Integer)
         Dim dd As Boolean, t As String
         Dim nparend As Integer = ModMain.nDesignSection
-        nparend = GetMyDSparent(DesignSections, nparend)
+        nparend = GetMyDSparent(Project3D.DesignSections, nparend)
         'message cannot be made batable because states are continuously changing in time
         '(values here are those stored as the active parameters in deepex I/O)
         t = lstr(5123) + vbCrLf
@@ -254,16 +254,16 @@ Partial Public Class DeepMainElegant
             bb = TOG_KpC2.Pressed
             ires = MsgBox(t, 4, lstr(5124))
             If ires = vbYes Then dd = True Else dd = False
-            Dim nst As Integer = DesignSections(nDesignSection).StageCur
+            Dim nst As Integer = Project3D.DesignSections(nDesignSection).StageCur
             'WALL #2
             WallList = GenerateWallListForSecondWall()
             Dim idstage = 34
             ' The same id 34 as TOG_KpC1. Only the wall list tells the two apart.
-            Update_Calc_CommandNewDS(DesignSections(nparend), nst, idstage, bb, 0, dd, False, WallList, 0)
+            Update_Calc_CommandNewDS(Project3D.DesignSections(nparend), nst, idstage, bb, 0, dd, False, WallList, 0)
         Catch ex As Exception
 
         End Try
-        ExamineAllLinks(nparend, DesignSections)
+        ExamineAllLinks(nparend, Project3D.DesignSections)
         refreshViews()
         MyBase.Invalidate()
     End Sub
@@ -453,7 +453,7 @@ Partial Public Class DeepMainElegant
     Private Sub BTN_AutoThrustOptions_Click(sender As Object, e As EventArgs) Handles BTN_AutoThrustOptions.Click
         Dim nu = nDesignSection
         Dim iw As Integer
-        nu = GetMyDSparent(DesignSections, nu)
+        nu = GetMyDSparent(Project3D.DesignSections, nu)
         Try
             iw = 0
             iw = CHK_UseWall.SelectedIndex
@@ -467,10 +467,10 @@ Partial Public Class DeepMainElegant
                 End If
             End If
             Try
-                Dim FRMresults As New FRM_AutoThrustCalculations(nu, DesignSections(nDesignSection).StageCur, iw)
+                Dim FRMresults As New FRM_AutoThrustCalculations(nu, Project3D.DesignSections(nDesignSection).StageCur, iw)
                 ' A nonzero GetVals is the only case that makes links get re-examined.
                 If FRMresults.GetVals <> 0 Then
-                    ExamineAllLinks(nu, DesignSections)
+                    ExamineAllLinks(nu, Project3D.DesignSections)
                 End If
             Catch ex As Exception
                 ' Errors from the thrust form are shown in full. Errors outside it are ignored.

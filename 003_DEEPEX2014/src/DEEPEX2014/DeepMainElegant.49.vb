@@ -181,7 +181,7 @@ Partial Public Class DeepMainElegant
             ' when the mode is switched on, so earlier custom edits survive.
             If (Project3D.DesignSections(nDS).LayerLines Is Nothing) Then
 
-                Project3D.DesignSections(nDS).GenerateSurfaceLines(, Project3D)
+                Project3D.DesignSections(nDS).GenerateSurfaceLines(0, Project3D)
             Else
                 If (myval) Then
                 Else
@@ -212,7 +212,7 @@ Partial Public Class DeepMainElegant
             If (answer = MsgBoxResult.Yes) Then
                 ' Regenerating the surface lines replaces every custom layer edit with lines
                 ' rebuilt from the boring.
-                Project3D.DesignSections(nDS).GenerateSurfaceLines(, Project3D)
+                Project3D.DesignSections(nDS).GenerateSurfaceLines(0, Project3D)
 
             End If
         Catch ex As Exception

@@ -404,7 +404,7 @@ Partial Class DeepMainElegant
             Try
 
                 If TabControlDesignSection.TabPages IsNot Nothing Then
-                    For Each subtab As TabPage In TabControlDesignSection.TabPages
+                    For Each subtab As System.Windows.Forms.TabPage In TabControlDesignSection.TabPages
 
                         ' The Project Plan tab is removed here and recreated below, so it reflects
                         ' the newly chosen location.

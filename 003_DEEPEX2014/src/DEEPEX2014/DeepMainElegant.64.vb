@@ -369,7 +369,7 @@ Partial Public Class DeepMainElegant
 
 
             'check for tab
-            For Each tab As TabPage In TabControlDesignSection.TabPages
+            For Each tab As System.Windows.Forms.TabPage In TabControlDesignSection.TabPages
                 ' An existing topo tab is brought forward instead of a second one being added.
                 If tab.Name = gpname_Topo Then
                     TabControlDesignSection.SelectedTab = tab
@@ -378,7 +378,7 @@ Partial Public Class DeepMainElegant
             Next
 
             Dim loTopoView As New UCONTROL_TopoReport(MySite)
-            Dim grtabTopo As New TabPage(gpname_Topo)
+            Dim grtabTopo As New System.Windows.Forms.TabPage(gpname_Topo)
             grtabTopo.Name = gpname_Topo
             grtabTopo.Controls.Add(loTopoView)
             Me.TabControlDesignSection.TabPages.Add(grtabTopo)

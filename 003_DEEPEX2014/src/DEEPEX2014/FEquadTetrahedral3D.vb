@@ -848,7 +848,7 @@ Public Class FEquadTetrahedral3D
     End Sub
 
 
-    Function renderObject(ByRef color As Color, ByRef ShowDeform As Boolean, ByRef deformscale As Double)
+    Function renderObject(ByRef color As Color, Optional ByRef ShowDeform As Boolean = False, Optional ByRef deformscale As Double = 0)
         Dim myobject As New GraphicsObjectInt
         Dim factor_deform As Double = 0
         Dim N1, N2, N3 As FEnode3D

@@ -48,7 +48,7 @@ Public Class FRM_CALTRANS_OPTIONS
     ''' </summary>
     Private Sub InitFormLocale()
         Try
-            InitFormLocale(Me)
+            MOD_Localization.InitFormLocale(Me)
         Catch ex As Exception
 
         End Try

@@ -66,7 +66,7 @@ Public Class FRM_DrawConcreteSection
 
         ' SCL must be set before the modal dialog opens, because the handlers divide by it. New
         ' returns only after the form closes.
-        SCL = DetailSec.SetDrawScale(, , PIC_Draw1.Height, PIC_Draw1.Width, LocalInfo)
+        SCL = DetailSec.SetDrawScale(0, 0, PIC_Draw1.Height, PIC_Draw1.Width, LocalInfo)
         ShowDialog()
 
     End Sub
@@ -75,7 +75,7 @@ Public Class FRM_DrawConcreteSection
         ' Any drawing error jumps to the end, leaving the rest of this paint undone.
         On Error GoTo 10
         ' The scale is recomputed on every paint so it follows the picture box size.
-        SCL = DetailSec.SetDrawScale(, , PIC_Draw1.Height, PIC_Draw1.Width, LocalInfo)
+        SCL = DetailSec.SetDrawScale(0, 0, PIC_Draw1.Height, PIC_Draw1.Width, LocalInfo)
 
         Dim tempA As Boolean = False
         Dim tempB As Boolean = True

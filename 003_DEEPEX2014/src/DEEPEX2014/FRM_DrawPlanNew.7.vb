@@ -288,7 +288,7 @@ Partial Public Class FRM_DrawPlanNew
             MyC = MTXT_Command.Text.ToUpper
             MyCodes = ex.KeyValue
             '     8. Delete id entity
-            TypL = Project3D.DesignSections(nSectionCur).StageCur()
+            TypL = Project3D.DesignSections(nSectionCur).StageCur
 
             Try
                 ' KeyValue 46 is Delete. With an empty command box the handler exits before the

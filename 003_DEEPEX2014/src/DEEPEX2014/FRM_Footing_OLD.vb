@@ -30,6 +30,26 @@ Public Class FRM_Footing_OLD
         InitFormLocale()
         AddControlFormToXml(Me, xDoc, node)
     End Sub
+    ''' <summary>
+    ''' Edits footing nF of Project3D.Footings at stage MyN; the dialog runs modally inside the
+    ''' constructor. iMode 0 marks the footing as newly added, so Dispose removes it unless OK was
+    ''' pressed. OptGetFrom3DProject lets GetMyForm take the stage from the 3D project. nBldg, ni and
+    ''' nj are not read here.
+    ''' </summary>
+    Public Sub New(ByVal iMode As Integer, ByVal nF As Integer, ByVal nU As Integer, ByVal MyN As Integer, ByVal InputIsBuilding As Boolean, ByVal nBldg As Integer, ByVal ni As Integer, ByVal nj As Integer, ByVal nSectionCur1 As Integer, ByVal OptGetFrom3DProject As Boolean)
+        InitializeComponent()
+        InitFormLocale()
+        nSectionCur = nSectionCur1
+        nStages = Project3D.DesignSections(nSectionCur).Nstages
+        If iMode = 0 Then NewFoot = True : nF1 = nF
+        MyXmin = Project3D.DesignSections(nSectionCur).ProjectInfo.Left
+        MyXmax = Project3D.DesignSections(nSectionCur).ProjectInfo.Right
+        UpdateMyUnits(nU)
+        Project3D.Footings.Item(nF).Copy(tempFT, True, False)
+        UpdateMyForm(Project3D.Footings.Item(nF), MyN, Project3D)
+        ShowDialog()
+        If GetVals Then GetMyForm(Project3D.Footings.Item(nF), MyN, Project3D, OptGetFrom3DProject)
+    End Sub
 
 #Region "Validation Routines"
     Private Sub ValidatePositiveNumber(ByVal sender As Object)

@@ -527,7 +527,7 @@ L2:
         savestrut.InitialDirectory = ParentDirectory & "TXTdata\StrutDatabase"
         Dim Result As DialogResult = savestrut.ShowDialog()
         If Result = Windows.Forms.DialogResult.OK Then
-            FileNum = 189
+            Dim FileNum As Integer = 189
             ' From here on errors are skipped, so a failed write gives no message.
             On Error Resume Next
             Dim Output As String

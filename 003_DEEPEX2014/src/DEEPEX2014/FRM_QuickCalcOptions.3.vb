@@ -19,6 +19,7 @@ Imports Elegant.Ui
 
 Namespace DEEPEX2014
 Partial Public Class FRM_QuickCalcOptions
+    Inherits Form
     ''' <summary>
     ''' The option pages, as the OptionSelect numbers callers pass (6 settlement, 7/8 the PARATIE
     ''' pair, 19 basal, 25 adaptive drive pressure), in the order this form lists them.
@@ -82,7 +83,6 @@ Partial Public Class FRM_QuickCalcOptions
         A25 = 25
         A26 = 26
     End Enum
-    Inherits Form
 
     Private Sub Update_CalcForm(ByVal MyST As MOD_StageClass.Stage, ByVal nDES As Integer, ByVal MyN As Integer)
         Dim DoVisibleOption(20) As Boolean

@@ -19,6 +19,8 @@ Partial Public Class FRM_Wall
     Public InitWallTypeClass As Integer = -1
     Private Winst As New MOD_WallTemplate.WallInstance
     Private MultGridIsUpdatingB As Boolean = False
+    Private StageCur As Integer 'current stage number
+    Private GetValues As Boolean
 
 
     Friend WithEvents GroupBox7FB As System.Windows.Forms.GroupBox

@@ -480,7 +480,7 @@ Partial Public Class FRM_linings
     ''' </summary>
     Private Sub TXT_tP_Validated(sender As Object, e As EventArgs) Handles TXT_Pipe_Tp.Validated
 
-        ErrorProvider1.SetError(CType(sender, Control), "")
+        ErrorProvider1.SetError(CType(sender, System.Windows.Forms.Control), "")
         Dim txt As String = sender.text 'new section name
         Dim tempTP As Double = sender.Text
         Dim tempD = MyW1(nLST).Beam.D
@@ -513,13 +513,13 @@ Partial Public Class FRM_linings
             If X <= 0 Then Throw New Exception("Pipe thickness must > 0 ")
         Catch ex As Exception
             e.Cancel = True
-            ErrorProvider1.SetError(CType(sender, Control), ex.Message)
+            ErrorProvider1.SetError(CType(sender, System.Windows.Forms.Control), ex.Message)
         End Try
     End Sub
 
     Private Sub TXT_Pipe_OD_Validated(sender As Object, e As EventArgs) Handles TXT_Pipe_OD.Validated
 
-        ErrorProvider1.SetError(CType(sender, Control), "")
+        ErrorProvider1.SetError(CType(sender, System.Windows.Forms.Control), "")
         Dim txt As String = sender.text 'new section name
         Dim tempD As Double = sender.Text
         Dim TP As Double = MyW1(nLST).Beam.tP

@@ -373,7 +373,7 @@ Public Class Graphics2D
     ''' fill of each quarter chosen by Mod_Math.IsOdd(i). Point 0 is the centre and points 1 to 39
     ''' trace the quarter's arc.
     ''' </summary>
-    Sub drawCg(ByVal x, ByVal y)
+    Sub drawCg(Optional ByVal x = 0, Optional ByVal y = 0)
         Dim p(39) As Point
 
         Dim i, j As Integer

@@ -288,7 +288,7 @@ Module MOD_3DCalculator
 
                     ' The free length is recomputed on every reset from the current nodes and
                     ' walers.
-                    S3(i).MySupport.Lfree = S3(i).Return_NetLength(P3.NODES, P3.GeneralInfo, , , , P3.WaleSegments, P3)    'all active values
+                    S3(i).MySupport.Lfree = S3(i).Return_NetLength(P3.NODES, P3.GeneralInfo, 0.0#, 0.0#, False, P3.WaleSegments, P3)    'all active values
                 Next
             End If
         End Sub
@@ -541,7 +541,7 @@ Module MOD_3DCalculator
         End Function
         Public Sub ExplodeItems(ByRef W As List(Of WaleSegment), ByRef S3 As List(Of Strut3DD), ByRef P3 As Project3D_Deep)
             If Not W Is Nothing Then
-                Dim WL As New WaleSegment(False)
+                Dim WL As New WaleSegment(False, Nothing)
                 WL.Explode_All(W, P3.WaleSections)
             End If
 
@@ -552,7 +552,7 @@ Module MOD_3DCalculator
         End Sub
         Public Sub ExplodeItemsByLevel(ByRef W As List(Of WaleSegment), ByRef S3 As List(Of Strut3DD), ByRef ELS() As Double, ByRef WaleSections As List(Of WaleSection))
             If Not W Is Nothing Then
-                Dim WL As New WaleSegment(False)
+                Dim WL As New WaleSegment(False, Nothing)
                 WL.Exlode_ByElevations(W, ELS, WaleSections)
             End If
 
@@ -892,7 +892,7 @@ Module MOD_3DCalculator
                 Next
             Next
 
-            Dim MyWL As New WaleSegment(False)
+            Dim MyWL As New WaleSegment(False, Nothing)
             Dim Index As Integer = 0
             ' The highest remaining load starts each chain. Each pass removes at least the
             ' starting waler, so the loop ends.

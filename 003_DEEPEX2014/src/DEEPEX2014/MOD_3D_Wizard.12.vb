@@ -13,7 +13,7 @@ Partial Module MOD_3D_Wizard
             Dim subwayline2ViewAsTallProfileSectionItems As New List(Of SubwayVerticalViewItem)
             'generate detailed subway path
             Dim uPathfullDes As New List(Of Node3D)
-            uPathfullDes = u.GenerateFullPathPointListWithElevations()
+            uPathfullDes = u.GenerateFullPathPointListWithElevations(0)
             Dim uPathfullDesWithOffset As New List(Of Node3D)
             ' The offset path is the one that gets split at station edges and cut into view
             ' segments. The plain path stays unchanged as the reference that offset nodes are
@@ -192,7 +192,7 @@ Partial Module MOD_3D_Wizard
         ''' </summary>
         Public Shared Sub GenerateGeotechSectionsAlongSubwayLine(ByRef u As SubwayAlignment, ByRef OffSet As Double, ByRef MyN0 As Integer, ByRef P3 As Project3D_Deep)
             Dim v As New List(Of Node3D)
-            v = u.GenerateFullPathPointListWithElevations
+            v = u.GenerateFullPathPointListWithElevations(0)
             Dim NewTag As String = GenerateGeotechSectionsAlongNodes(P3, v, u.GeoSectionTag, "Subway line: " & u.Name)
             ' Keeping the returned tag makes the next call find this section instead of creating
             ' another.

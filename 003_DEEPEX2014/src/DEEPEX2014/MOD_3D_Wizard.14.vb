@@ -179,7 +179,7 @@ Partial Module MOD_3D_Wizard
 
             'New Wall perimeter needs to be linked to the provided Perimeter3D...
             Dim WPER As New MOD_WallPerimeters.WallPerimeter(True, P3)
-            WPER.SetFromPerimeter(PerIOR, IDper, 0, , , , P3)
+            WPER.SetFromPerimeter(PerIOR, IDper, 0, 0, 0, 0, P3)
 
             Dim L_Wall As Double = FRM.TXT_Lwall.Text
             For Each seg In WPER.SEGS
@@ -339,7 +339,7 @@ Partial Module MOD_3D_Wizard
                                     ' A single brace sits at mid-length of the first wale, e.g. a
                                     ' length of 8 gives 4. Both ends use this offset, and the
                                     ' second wale's own length is not read.
-                                    ST_INCL.OFFset1 = P3.WaleSegments(INDF1).ReturnLength(P3) / 2
+                                    ST_INCL.OFFset1 = P3.WaleSegments(INDF1).ReturnLength(P3, False) / 2
 
                                     ST_INCL.UseWaleN2 = True
                                     ST_INCL.N2 = P3.WaleSegments(INDF2).N1
@@ -371,7 +371,7 @@ Partial Module MOD_3D_Wizard
                                     ' Two braces sit at the quarter and three-quarter points of
                                     ' the first wale, e.g. a length of 8 gives 2 and 6. Each brace
                                     ' uses the same offset at both ends.
-                                    ST_INCL.OFFset1 = P3.WaleSegments(INDF1).ReturnLength(P3) * 0.25
+                                    ST_INCL.OFFset1 = P3.WaleSegments(INDF1).ReturnLength(P3, False) * 0.25
                                     ST_INCL.UseWaleN2 = True
                                     ST_INCL.N2 = P3.WaleSegments(INDF2).N1
                                     ST_INCL.WL2_Index = INDF2
@@ -391,7 +391,7 @@ Partial Module MOD_3D_Wizard
                                     ST_INCL_b.WL1_Index = INDF1
                                     ST_INCL_b.WL1_TAG = P3.WaleSegments(INDF1).Tag
                                     ST_INCL_b.N1 = P3.WaleSegments(INDF1).N1
-                                    ST_INCL_b.OFFset1 = P3.WaleSegments(INDF1).ReturnLength(P3) * 0.75
+                                    ST_INCL_b.OFFset1 = P3.WaleSegments(INDF1).ReturnLength(P3, False) * 0.75
                                     ST_INCL_b.UseWaleN2 = True
                                     ST_INCL_b.N2 = P3.WaleSegments(INDF2).N1
                                     ST_INCL_b.WL2_Index = INDF2

@@ -46,7 +46,7 @@ Partial Module MOD_3D_Wizard
 
             Dim FourND As New List(Of NODE)
             Dim iLastSlab As Integer = P3.Slabs3D.Count - 1
-            Dim ND1 As List(Of NODE) = S1.GetStartEndNodes(MyN, P3.NODES, P3.GeneralInfo, P3.WaleSegments, , P3)
+            Dim ND1 As List(Of NODE) = S1.GetStartEndNodes(MyN, P3.NODES, P3.GeneralInfo, P3.WaleSegments, False, P3)
             FourND.Add(ND1(0))
 
 
@@ -54,7 +54,7 @@ Partial Module MOD_3D_Wizard
             Dim iD2 As Integer = 3
             Dim iR11 As Integer = 1
             Dim iR12 As Integer = 2
-            Dim ND2 As List(Of NODE) = S2.GetStartEndNodes(MyN, P3.NODES, P3.GeneralInfo, P3.WaleSegments, , P3)
+            Dim ND2 As List(Of NODE) = S2.GetStartEndNodes(MyN, P3.NODES, P3.GeneralInfo, P3.WaleSegments, False, P3)
             Dim pt As New NODE(0)
             Dim IsOTHERSTART As Boolean = False
             ' If the lines joining matching ends of S1 and S2 cross, S2 runs the opposite way. Its
@@ -553,7 +553,7 @@ Partial Module MOD_3D_Wizard
             If AfIndex < 0 Then
                 Return -1
             Else
-                Dim L As Double = w1.ReturnLength(P3)
+                Dim L As Double = w1.ReturnLength(P3, False)
                 Dim IsStart, IsEnd As Boolean
                 IsStart = False
                 IsEnd = False

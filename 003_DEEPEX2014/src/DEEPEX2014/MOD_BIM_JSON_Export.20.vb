@@ -250,7 +250,7 @@ Partial Module MOD_BIM_JSON_Export
             Dim tb As Tieback = P3.Tiebacks(anchor.TB_Index)
 
             ' Get anchor geometry (start and end nodes)
-            Dim startEndNodes As List(Of NODE) = anchor.GetStartEndNodes(P3.DesignSections, P3.NODES, , P3.WaleSegments, P3.WallPerimeters, , P3)
+            Dim startEndNodes As List(Of NODE) = anchor.GetStartEndNodes(P3.DesignSections, P3.NODES, 0, P3.WaleSegments, P3.WallPerimeters, False, P3)
             Dim endNodeDistance As Double
 
             ' Returning before anything is written means no entity ids are used for an anchor

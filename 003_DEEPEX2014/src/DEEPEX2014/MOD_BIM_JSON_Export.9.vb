@@ -433,7 +433,7 @@ Partial Module MOD_BIM_JSON_Export
             walerId = 0
 
             ' Find the distance in-between the Nodes that make up the waler segment
-            Dim WSegNodes As List(Of MOD_NodeClass.NODE) = S3.GetStartEndNodes(P3.NODES, P3.NODES_VAR, P3.WallPerimeters, P3.WaleSegments)
+            Dim WSegNodes As List(Of MOD_NodeClass.NODE) = S3.GetStartEndNodes(P3.NODES, P3.NODES_VAR, P3.WallPerimeters, P3.WaleSegments, True)
 
             If WSegNodes Is Nothing Then Return ""
             ' Start and end nodes are both required.

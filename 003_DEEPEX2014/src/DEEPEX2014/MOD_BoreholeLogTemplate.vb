@@ -22,6 +22,15 @@ Partial Module MOD_BoreholeLogTemplate
         Public Tag As String
 
         ''' <summary>
+        ''' Starts with empty column and header lists; with SetTag the template also takes the next template tag.
+        ''' </summary>
+        Public Sub New(Optional SetTag As Boolean = False)
+            Columns = New List(Of BoreholeColumn)
+            Headers = New List(Of HeaderBox)
+            If SetTag Then Tag = GeoBaseProjectInfo.GetNextTemplateTag()
+        End Sub
+
+        ''' <summary>
         ''' Builds one column of Type 9 and stacks three graphs in it: SPT, Atterberg limits and
         ''' percent fines. All three share the 132-unit width and are added to Axes in that order.
         ''' </summary>

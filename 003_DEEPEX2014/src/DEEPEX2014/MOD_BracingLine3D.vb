@@ -91,7 +91,7 @@ Public Module MOD_BracingLine3D
         ''' <param name="ValFound">the out value is ONLY for IsRelativePos = False</param>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Function GetElevationAtL(ByRef L As Double, IsRelativePos As Boolean, Optional ByRef ValFound As Boolean = False) As Double
+        Function GetElevationAtL(ByRef L As Double, Optional IsRelativePos As Boolean = False, Optional ByRef ValFound As Boolean = False) As Double
             Dim ELEV As Double = -1.0
             Dim I, npt As Integer
             ' PT must hold at least one point, since PT(0) is read below.

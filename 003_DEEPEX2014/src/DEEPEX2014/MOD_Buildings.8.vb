@@ -51,7 +51,7 @@ Partial Module MOD_Buildings
             ' Pile stage arrays are sized to the building's stage count before IsActive is copied,
             ' so the pile is active in the same stages as the building.
             MyPILE.MyPile.MyPile.Redim_InputDataNstages(IsActive.GetUpperBound(0), False)
-            Array_Copy(IsActive, MyPILE.MyPile.MyPile.IsActive)
+            Array_Copy(IsActive, MyPILE.MyPile.MyPile.IsActive, 0)
 
 
             For Each F As Footing In Foot

@@ -155,7 +155,7 @@ Module MOD_CPTprofiler
 
 			'Set indexes
 			For Each ML In MatchedLayers
-				For Each pi In ML.v
+				For Each pi As CPT_profile_Index In ML.v
 					Dim ly As New SoilLayer With _
 						{.LayerIndx = ML.soilType,
 						.OCR = SL(ML.soilType).OCR}

@@ -1525,7 +1525,7 @@ stopfunction:
 
                 Dim vOut As New List(Of ValriLix.Entities.sTopoPoint)
                 Dim nodesvectors As New List(Of NODE)
-                Dim meshtris As New List(Of MeshTriangle)
+                Dim meshtris As New List(Of MOD_ExtrudedStructure.MeshTriangle)
                 Dim latlngnodelist As New List(Of NODE)
                 Dim nodesvectorsupperPart As New List(Of NODE)
                 For Each vertex In aStdm.vertexList
@@ -1546,7 +1546,7 @@ stopfunction:
                 Next
                 Dim triangle_count As Integer = 0
                 For Each aStriangle In aStdm.triangleList
-                    Dim TMPtriangleMesh As New MeshTriangle
+                    Dim TMPtriangleMesh As New MOD_ExtrudedStructure.MeshTriangle
                     TMPtriangleMesh.N1 = CInt(aStriangle.v0)
                     TMPtriangleMesh.N2 = CInt(aStriangle.v1)
                     TMPtriangleMesh.N3 = CInt(aStriangle.v2)

@@ -455,7 +455,7 @@ Partial Public Module MOD_Concrete
 
     End Function
 
-    Public Sub UploadARebarCBX(ByRef target As ComboBox, Source() As Rebar, Standard As Integer)
+    Public Sub UploadARebarCBX(ByRef target As Object, Source() As Rebar, Standard As Integer) 'a ComboBox or a grid's combo box column: both hold Items
         ' This always passes OptMesh 0, so bars and wires are both listed.
         UploadARebarCBXBase(target, Source, Standard, 0)
 
@@ -513,7 +513,7 @@ Partial Public Module MOD_Concrete
     ''' no standard filter. Items are appended, so the caller must clear the list first. The other
     ''' overloads repeat this logic for other list types.
     ''' </summary>
-    Public Sub UploadARebarCBXBase(ByRef target As ComboBox, Source() As Rebar, Standard As Integer, ByRef OptMesh As Integer)
+    Public Sub UploadARebarCBXBase(ByRef target As Object, Source() As Rebar, Standard As Integer, ByRef OptMesh As Integer)
         Dim i, N As Integer
 
         N = Source.GetUpperBound(0)

@@ -122,13 +122,13 @@ ByRef UseBondValue As Boolean, ByRef HA As Helical_Analysis_Settings, ByRef IsTe
                         End If
 
                         Dim GammaSet As EC7_PileResistanceFactorSet = SoilCodes(DS.Staging(0).S(MyN).SoilCode_Index).PileFactorsEC7_2023(PileType)
-                        out = GammaSet.ReturnCombBasedOnPileType.GammaS
+                        out = GammaSet.ReturnCombBasedOnPileType(1).GammaS
 
                         ' In tension GammaST replaces GammaS. ReturnGammaRD below also receives
                         ' IsTension.
                         If IsTension Then
                             Dim tSet As EC7_PileResistanceFactorSet = SoilCodes(DS.Staging(0).S(MyN).SoilCode_Index).PileFactorsEC7_2023(PileType)
-                            out = tSet.ReturnCombBasedOnPileType.GammaST
+                            out = tSet.ReturnCombBasedOnPileType(1).GammaST
                         End If
 
                         'this internally accounts for the potential of custom values
@@ -156,11 +156,11 @@ ByRef UseBondValue As Boolean, ByRef HA As Helical_Analysis_Settings, ByRef IsTe
                         End If
 
                         Dim GammaSet As EC7_PileResistanceFactorSet = tempUserCode.PileFactorsEC7_2023(PileType)
-                        out = GammaSet.ReturnCombBasedOnPileType.GammaS
+                        out = GammaSet.ReturnCombBasedOnPileType(1).GammaS
 
                         If IsTension Then
                             Dim tSet As EC7_PileResistanceFactorSet = tempUserCode.PileFactorsEC7_2023(PileType)
-                            out = tSet.ReturnCombBasedOnPileType.GammaST
+                            out = tSet.ReturnCombBasedOnPileType(1).GammaST
                         End If
 
                         'this internally accounts for the potential of custom values

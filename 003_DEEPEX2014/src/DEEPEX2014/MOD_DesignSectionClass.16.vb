@@ -36,7 +36,7 @@ Partial Module MOD_DesignSectionClass
             Dim NWalls As Integer = Me.GetNumberOfWalls
 
             ' The bound is inclusive, so Staging needs NWalls + 1 entries.
-            For Mywall = 0 To NWalls
+            For Mywall As Integer = 0 To NWalls
                 ' The wall-type checks apply only to walls that do not use RT walls.
                 If Me.Staging(Mywall).MyWall.UseRT_Wall = False Then
                     If WSEC(Me.Staging(Mywall).MyWall.MyWallIndex).WallType = DesignSection.SurchargeMethod_Wedge_SoilThrustFirst Then

@@ -768,7 +768,7 @@ JUMP3:
             If DS.WaleBeams.Count = 0 Then GoTo JUMP5
             For I = 0 To DS.WaleBeams.Count - 1
 
-                If DS.WaleBeams(I).StressCheckmax() > 1 Then
+                If DS.WaleBeams(I).StressCheckmax > 1 Then
                     KK = 2
                     GoTo JUMP
                 End If
@@ -786,7 +786,7 @@ JUMP5:
                         ' An R_BEAM with no MyRes keeps MAXFX at 0 and passes.
                         If Not ZZZ.MyRes Is Nothing Then MAXFX = ZZZ.MyRes.STRmax
                     Case Else
-                        MAXFX = ZZZ.MySupport.StressCheckMax()
+                        MAXFX = ZZZ.MySupport.StressCheckMax
                 End Select
                 If MAXFX > 1 Then
                     KK = 2

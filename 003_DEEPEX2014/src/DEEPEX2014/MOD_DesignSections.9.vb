@@ -544,7 +544,7 @@ NextI:
                     ' Exit For, not Continue For: the first undetermined wall, or auto redesign
                     ' being off for the section, drops every remaining wall of this section.
                     If (DS(j).ReqWall_IsDetermined(i) = False) Then Exit For
-                    If (DS(j).Auto_Redesign_Wall() = False) Then Exit For
+                    If (DS(j).Auto_Redesign_Wall = False) Then Exit For
                     'For Each DS Check Critical Condition and record Wall section form the DS
                     Determine_CriticalWallparameters(DS(j).ReqWall(i), CurrentMax, CurrentMaxCritSurchargeSafetyFactor, CriticalCritCondition, CriticalSurchargeCondition)
                     If CriticalSurchargeCondition = "N/A" Then

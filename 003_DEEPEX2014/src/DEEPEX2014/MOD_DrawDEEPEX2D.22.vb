@@ -90,7 +90,7 @@ skipL:
                 Next
                 ' MultL and MultR are passed so the graph routine can relate the moment curve to
                 ' the same capacities used for the colour bands.
-                Call MODgraphs.Draw_NewSinglePointGraphDashed(g, 0, temp, MyWW.RES.EL, MyWW.S, MyG, DrawResultsSettings(8), SCLDraw, MyWW.RES.x, Xo, Yo, Show_MinMax, TXT, DrawResultsSettings(8).CustomType, DrawResultsSettings(8).MyFillBrush, , MyGS, iLOAD, MyWW.RES.MultL, MyWW.RES.MultR, MyFont)
+                Call MODgraphs.Draw_NewSinglePointGraphDashed(g, 0, temp, MyWW.RES.EL, MyWW.S, MyG, DrawResultsSettings(8), SCLDraw, MyWW.RES.x, Xo, Yo, Show_MinMax, TXT, DrawResultsSettings(8).CustomType, DrawResultsSettings(8).MyFillBrush, False, MyGS, iLOAD, MyWW.RES.MultL, MyWW.RES.MultR, MyFont)
 
 
                 YY1 = Yo + (MyG.Ymax - MyWWinst.Top) * ScaleY
@@ -229,14 +229,14 @@ skipL:
 
                 ' The positive and negative global envelopes reuse the same temp array and are
                 ' drawn as two separate calls with the same style.
-                Call MODgraphs.Draw_NewSinglePointGraph(g, 0, temp, MyWW.RES.EL, MyWW.S, MyG, DrawResultsSettings(8), SCLDraw, MyWW.RES.x, Xo, Yo, True, TXT, 1, DrawResultsSettings(8).MyFillBrush, , MyGS, iLOAD, MyFont)
+                Call MODgraphs.Draw_NewSinglePointGraph(g, 0, temp, MyWW.RES.EL, MyWW.S, MyG, DrawResultsSettings(8), SCLDraw, MyWW.RES.x, Xo, Yo, True, TXT, 1, DrawResultsSettings(8).MyFillBrush, False, MyGS, iLOAD, MyFont)
 
 
                 For I = 0 To MyWW.RES.MenvNglobal.GetUpperBound(0)
                     temp(I, 0) = -MyWW.RES.MenvNglobal(I)
                 Next
 
-                Call MODgraphs.Draw_NewSinglePointGraph(g, 0, temp, MyWW.RES.EL, MyWW.S, MyG, DrawResultsSettings(8), SCLDraw, MyWW.RES.x, Xo, Yo, True, TXT, 1, DrawResultsSettings(8).MyFillBrush, , MyGS, iLOAD, MyFont)
+                Call MODgraphs.Draw_NewSinglePointGraph(g, 0, temp, MyWW.RES.EL, MyWW.S, MyG, DrawResultsSettings(8), SCLDraw, MyWW.RES.x, Xo, Yo, True, TXT, 1, DrawResultsSettings(8).MyFillBrush, False, MyGS, iLOAD, MyFont)
 
             Catch ex As Exception
             End Try
@@ -273,10 +273,10 @@ skipL:
             If MyWW.dxSlave IsNot Nothing Then
                 ' The divisor is 1 because deflections are not divided by the spacing the way
                 ' moments are.
-                Call MODgraphs.Draw_NewSinglePointGraph(g, MyN, MyWW.dxSlave, MyWW.RES.EL, 1, MyG, DrawResultsSettings(ResultsSystem.Deflections), SCLDraw, MyWW.RES.x, Xo, Yo, Show_MinMax, MyStr, 2, DrawResultsSettings(8).MyFillBrush, , MyGS, PREC, MyFont)
+                Call MODgraphs.Draw_NewSinglePointGraph(g, MyN, MyWW.dxSlave, MyWW.RES.EL, 1, MyG, DrawResultsSettings(ResultsSystem.Deflections), SCLDraw, MyWW.RES.x, Xo, Yo, Show_MinMax, MyStr, 2, DrawResultsSettings(8).MyFillBrush, False, MyGS, PREC, MyFont)
             End If
 
-            Call MODgraphs.Draw_NewSinglePointGraph(g, MyN, MyWW.dx, MyWW.RES.EL, 1, MyG, DrawResultsSettings(ResultsSystem.Deflections), SCLDraw, MyWW.RES.x, Xo, Yo, Show_MinMax, MyStr, 2, DrawResultsSettings(ResultsSystem.Deflections).MyFillBrush, , MyGS, PREC, MyFont)
+            Call MODgraphs.Draw_NewSinglePointGraph(g, MyN, MyWW.dx, MyWW.RES.EL, 1, MyG, DrawResultsSettings(ResultsSystem.Deflections), SCLDraw, MyWW.RES.x, Xo, Yo, Show_MinMax, MyStr, 2, DrawResultsSettings(ResultsSystem.Deflections).MyFillBrush, False, MyGS, PREC, MyFont)
 
 L0:
 
@@ -310,8 +310,8 @@ L0:
 
             ' The negative and positive deflection envelopes are drawn as two separate arrays over
             ' the same elevations.
-            Call MODgraphs.Draw_NewSingleArrayGraph(g, MyWW.DXenvN, MyWW.RES.EL, 1, MyG, DrawResultsSettings(ResultsSystem.Deflections), SCLDraw, MyWW.RES.x, Xo, Yo, Show_MinMax, MyStr, 2, DrawResultsSettings(ResultsSystem.Deflections).MyFillBrush, , MyGS, PREC, MyFont)
-            Call MODgraphs.Draw_NewSingleArrayGraph(g, MyWW.DXenvP, MyWW.RES.EL, 1, MyG, DrawResultsSettings(ResultsSystem.Deflections), SCLDraw, MyWW.RES.x, Xo, Yo, Show_MinMax, MyStr, 2, DrawResultsSettings(ResultsSystem.Deflections).MyFillBrush, , MyGS, PREC, MyFont)
+            Call MODgraphs.Draw_NewSingleArrayGraph(g, MyWW.DXenvN, MyWW.RES.EL, 1, MyG, DrawResultsSettings(ResultsSystem.Deflections), SCLDraw, MyWW.RES.x, Xo, Yo, Show_MinMax, MyStr, 2, DrawResultsSettings(ResultsSystem.Deflections).MyFillBrush, False, MyGS, PREC, MyFont)
+            Call MODgraphs.Draw_NewSingleArrayGraph(g, MyWW.DXenvP, MyWW.RES.EL, 1, MyG, DrawResultsSettings(ResultsSystem.Deflections), SCLDraw, MyWW.RES.x, Xo, Yo, Show_MinMax, MyStr, 2, DrawResultsSettings(ResultsSystem.Deflections).MyFillBrush, False, MyGS, PREC, MyFont)
 L0:
             DrawResultsSettings(ResultsSystem.Deflections).UseLine = ALine
             DrawResultsSettings(ResultsSystem.Deflections).ShowArrows = AArrow
@@ -342,8 +342,8 @@ L0:
             Dim PREC As Integer = 2
             MyStr = MyI.UnitD  '"m"
 
-            Call MODgraphs.Draw_NewSingleArrayGraph(g, MyWW.DXenvNglobal, MyWW.RES.EL, 1, MyG, DrawResultsSettings(ResultsSystem.Deflections), SCLDraw, MyWW.RES.x, Xo, Yo, Show_MinMax, MyStr, 2, DrawResultsSettings(ResultsSystem.Deflections).MyFillBrush, , MyGS, PREC, MyFont)
-            Call MODgraphs.Draw_NewSingleArrayGraph(g, MyWW.DXenvPglobal, MyWW.RES.EL, 1, MyG, DrawResultsSettings(ResultsSystem.Deflections), SCLDraw, MyWW.RES.x, Xo, Yo, Show_MinMax, MyStr, 2, DrawResultsSettings(ResultsSystem.Deflections).MyFillBrush, , MyGS, PREC, MyFont)
+            Call MODgraphs.Draw_NewSingleArrayGraph(g, MyWW.DXenvNglobal, MyWW.RES.EL, 1, MyG, DrawResultsSettings(ResultsSystem.Deflections), SCLDraw, MyWW.RES.x, Xo, Yo, Show_MinMax, MyStr, 2, DrawResultsSettings(ResultsSystem.Deflections).MyFillBrush, False, MyGS, PREC, MyFont)
+            Call MODgraphs.Draw_NewSingleArrayGraph(g, MyWW.DXenvPglobal, MyWW.RES.EL, 1, MyG, DrawResultsSettings(ResultsSystem.Deflections), SCLDraw, MyWW.RES.x, Xo, Yo, Show_MinMax, MyStr, 2, DrawResultsSettings(ResultsSystem.Deflections).MyFillBrush, False, MyGS, PREC, MyFont)
 
 L0:
             DrawResultsSettings(ResultsSystem.Deflections).UseLine = ALine

@@ -73,7 +73,7 @@ Partial Module MOD_DrawDeepEX2D
 
             ' Capacities go in the doubled VultL/VultR arrays built above, not the per-node RES
             ' arrays.
-            Call MODgraphs.Draw_NewSinglePointGraph(g, 0, Mut, ELmont, MyWW.S, MyG, DrawResultsSettings(9), SCLDraw, MyWW.RES.x, Xo, Yo, Show_MinMax, Str, DrawResultsSettings(9).CustomType, DrawResultsSettings(9).MyFillBrush, , MyGS, wxi, VultL, VultR, MyFont, showSpring, DoNotUseBaseW)
+            Call MODgraphs.Draw_NewSinglePointGraph(g, 0, Mut, ELmont, MyWW.S, MyG, DrawResultsSettings(9), SCLDraw, MyWW.RES.x, Xo, Yo, Show_MinMax, Str, DrawResultsSettings(9).CustomType, DrawResultsSettings(9).MyFillBrush, False, MyGS, wxi, VultL, VultR, MyFont, showSpring, DoNotUseBaseW)
 
             ' The capacity outline and its labels are drawn only when Show_CapacityV is set.
             If Show_CapacityV = False Then
@@ -241,7 +241,7 @@ Partial Module MOD_DrawDeepEX2D
                 Next
 
                 ' Unlike Draw_Shear, the capacity arrays are passed per node, not doubled.
-                Call MODgraphs.Draw_NewSinglePointGraph(g, 0, Mut, ELmont, MyWW.S, MyG, DrawResultsSettings(9), SCLDraw, MyWW.RES.x, Xo, Yo, ShowMaxMinB, Str, 1, DrawResultsSettings(9).MyFillBrush, , MyGS, wxi, MyWW.RES.VultL, MyWW.RES.VultR, MyFont, showSpring)
+                Call MODgraphs.Draw_NewSinglePointGraph(g, 0, Mut, ELmont, MyWW.S, MyG, DrawResultsSettings(9), SCLDraw, MyWW.RES.x, Xo, Yo, ShowMaxMinB, Str, 1, DrawResultsSettings(9).MyFillBrush, False, MyGS, wxi, MyWW.RES.VultL, MyWW.RES.VultR, MyFont, showSpring)
 
                 For i As Integer = 0 To MyWW.RES.VJenvP.GetUpperBound(0)
                     k = i * 2
@@ -249,7 +249,7 @@ Partial Module MOD_DrawDeepEX2D
                     Mut(k + 1, 0) = MyWW.RES.VJenvN(i)
                 Next
 
-                Call MODgraphs.Draw_NewSinglePointGraph(g, 0, Mut, ELmont, MyWW.S, MyG, DrawResultsSettings(9), SCLDraw, MyWW.RES.x, Xo, Yo, ShowMaxMinB, Str, 1, DrawResultsSettings(9).MyFillBrush, , MyGS, wxi, MyWW.RES.VultL, MyWW.RES.VultR, MyFont, showSpring)
+                Call MODgraphs.Draw_NewSinglePointGraph(g, 0, Mut, ELmont, MyWW.S, MyG, DrawResultsSettings(9), SCLDraw, MyWW.RES.x, Xo, Yo, ShowMaxMinB, Str, 1, DrawResultsSettings(9).MyFillBrush, False, MyGS, wxi, MyWW.RES.VultL, MyWW.RES.VultR, MyFont, showSpring)
 
             Catch ex As Exception
 
@@ -308,7 +308,7 @@ Partial Module MOD_DrawDeepEX2D
                 Next
 
 
-                Call MODgraphs.Draw_NewSinglePointGraph(g, 0, Mut, ELmont, MyWW.S, MyG, DrawResultsSettings(9), SCLDraw, MyWW.RES.x, Xo, Yo, ShowMaxMinB, Str, 1, DrawResultsSettings(9).MyFillBrush, , MyGS, wxi, MyWW.RES.VultL, MyWW.RES.VultR, MyFont, showSpring)
+                Call MODgraphs.Draw_NewSinglePointGraph(g, 0, Mut, ELmont, MyWW.S, MyG, DrawResultsSettings(9), SCLDraw, MyWW.RES.x, Xo, Yo, ShowMaxMinB, Str, 1, DrawResultsSettings(9).MyFillBrush, False, MyGS, wxi, MyWW.RES.VultL, MyWW.RES.VultR, MyFont, showSpring)
 
                 For i As Integer = 0 To MyWW.RES.VJenvGlobalN.GetUpperBound(0)
                     k = i * 2
@@ -316,7 +316,7 @@ Partial Module MOD_DrawDeepEX2D
                     Mut(k + 1, 0) = MyWW.RES.VJenvGlobalN(i)
                 Next
 
-                Call MODgraphs.Draw_NewSinglePointGraph(g, 0, Mut, ELmont, MyWW.S, MyG, DrawResultsSettings(9), SCLDraw, MyWW.RES.x, Xo, Yo, ShowMaxMinB, Str, 1, DrawResultsSettings(9).MyFillBrush, , MyGS, wxi, MyWW.RES.VultL, MyWW.RES.VultR, MyFont, showSpring)
+                Call MODgraphs.Draw_NewSinglePointGraph(g, 0, Mut, ELmont, MyWW.S, MyG, DrawResultsSettings(9), SCLDraw, MyWW.RES.x, Xo, Yo, ShowMaxMinB, Str, 1, DrawResultsSettings(9).MyFillBrush, False, MyGS, wxi, MyWW.RES.VultL, MyWW.RES.VultR, MyFont, showSpring)
 
             Catch ex As Exception
 
@@ -447,7 +447,7 @@ Partial Module MOD_DrawDeepEX2D
 
                 ' Moments have one value per node, so EL is passed directly without the doubling
                 ' used for shear.
-                Call MODgraphs.Draw_NewSinglePointGraph(g, 0, MVold, MyWW.RES.EL, MyWW.S, MyG, DrawResultsSettings(8), SCLDraw, MyWW.RES.x, Xo, Yo, Show_MinMax, Str, DrawResultsSettings(8).CustomType, DrawResultsSettings(8).MyFillBrush, , MyGS, wxi, MyWW.RES.MultL, MyWW.RES.MultR, MyFont)
+                Call MODgraphs.Draw_NewSinglePointGraph(g, 0, MVold, MyWW.RES.EL, MyWW.S, MyG, DrawResultsSettings(8), SCLDraw, MyWW.RES.x, Xo, Yo, Show_MinMax, Str, DrawResultsSettings(8).CustomType, DrawResultsSettings(8).MyFillBrush, False, MyGS, wxi, MyWW.RES.MultL, MyWW.RES.MultR, MyFont)
 
                 qy = (CInt(Yo + (MyG.Ymax - MyWWinst.Top) * SCLY))
 

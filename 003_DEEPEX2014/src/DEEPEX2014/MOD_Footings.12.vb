@@ -121,8 +121,8 @@ Partial Module MOD_Footings
                 ' Walks backward so removals keep lower indices aligned. Points equal to 3 digits
                 ' in X and Y are treated as one intersection.
                 For iz = ReturnListOfInterectionsAlongLinePath.Count - 2 To 1 Step -1
-                    If Math.Round(ReturnListOfInterectionsAlongLinePath(iz).X, 3) = Math.Round(ReturnListOfInterectionsAlongLinePath(iz - 1).X, 3) Then
-                        If Math.Round(ReturnListOfInterectionsAlongLinePath(iz).Y, 3) = Math.Round(ReturnListOfInterectionsAlongLinePath(iz - 1).Y, 3) Then
+                    If Math.Round(ReturnListOfInterectionsAlongLinePath.Item(iz).X, 3) = Math.Round(ReturnListOfInterectionsAlongLinePath.Item(iz - 1).X, 3) Then
+                        If Math.Round(ReturnListOfInterectionsAlongLinePath.Item(iz).Y, 3) = Math.Round(ReturnListOfInterectionsAlongLinePath.Item(iz - 1).Y, 3) Then
                             ReturnListOfInterectionsAlongLinePath.RemoveAt(iz)
                         End If
                     End If

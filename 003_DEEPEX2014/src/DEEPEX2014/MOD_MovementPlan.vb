@@ -193,7 +193,7 @@ Public Module MOD_MovementPlan
                     MaxVal = 0
                 End If
 
-                For Each e In PT
+                For Each e As sTopoPoint In PT
                     MinVal = Math.Min(MinVal, e.z)
                     MaxVal = Math.Max(MaxVal, e.z)
                 Next
@@ -549,7 +549,7 @@ Public Module MOD_MovementPlan
             MaxVal = 0
             MinVal = 0
 
-            For Each e In PT
+            For Each e As sTopoPoint In PT
                 MaxVal = Math.Max(MaxVal, e.z)
                 MinVal = Math.Min(MinVal, e.z)
             Next

@@ -24,6 +24,7 @@ Namespace DEEPEX2014
             Dim txt3 As String
             Dim action_command As String
             Dim SurchargeNote As String = ""
+            Dim ibar As Integer
             Dim I As Integer
             Dim J As Integer
             Dim myTempDir As String

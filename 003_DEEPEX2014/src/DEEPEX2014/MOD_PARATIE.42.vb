@@ -289,7 +289,7 @@ Has_DONE:
             End If
 
             If s.IsIntersected(x) Then
-                Dim LastSoil As Integer = MyB.MyLayers(j).LayerIndx()
+                Dim LastSoil As Integer = MyB.MyLayers(j).LayerIndx
                 Dim BaseSoil As Integer = LastSoil
                 ' The upper bound nST is inclusive.
                 For k = 0 To nST

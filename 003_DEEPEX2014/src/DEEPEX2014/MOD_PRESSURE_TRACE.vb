@@ -3,7 +3,7 @@
 ' the stage writes and its labels read (Stage.ReturnKpShortString, the drive/resist labels in
 ' MOD_StageClass and MOD_DesignSectionClass).
 Namespace DEEPEX2014
-Public Module MOD_PRESSURE_TRACE
+Public Class MOD_PRESSURE_TRACE
     Public Enum PRES_METHODS
         Ka = 0
         Ko = 1
@@ -33,9 +33,9 @@ Public Module MOD_PRESSURE_TRACE
         USER = 4
         PassiveSlope = 5
     End Enum
-End Module
+End Class
 
-Public Module MOD_kp_Rankine_etc
+Public Class MOD_kp_Rankine_etc
     Public Enum KP_Coulomb_Theory
         ORIGINAL_COULOMB = 0
         CAQUOT_1936 = 1
@@ -45,7 +45,7 @@ Public Module MOD_kp_Rankine_etc
         EC7_Orr = 5
         ORIGINAL_COULOMB_DAS = 6
     End Enum
-End Module
+End Class
 
 ''' <summary>
 ''' The drive/resist method list: its method codes. Codes the stage labels name take their value;

@@ -235,7 +235,7 @@ Public Module MOD_Perimeters3D
         Public Function OFF(ByRef i As Integer) As Double
             Return PTS(i).OFF
         End Function
-        Public Function IsVAR(ByRef i As Integer) As Boolean
+        Public Function IsVAR(Optional ByRef i As Integer = 0) As Boolean
             Return PTS(i).IsVAR
         End Function
         Public Shared Sub WritePerimeters3Dtoxml(ByRef wn As XmlWriter, ByRef GENNAME As String, ByRef ID As String, ByRef P As List(Of Perimeter3D))

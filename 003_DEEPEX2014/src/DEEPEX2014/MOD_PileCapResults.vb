@@ -80,7 +80,7 @@ Partial Public Module MOD_PileCapResults
                     PileCapPileSummary.Dymax = Math.Max(PileCapPileSummary.Dymax, Math.Max(Math.Abs(Dy1), Math.Abs(Dy2)))
                     StageCapSummary(i2).Dymax = Math.Max(StageCapSummary(i2).Dymax, Math.Max(Math.Abs(Dy1), Math.Abs(Dy2)))
 
-                    fpil.MyPile.ReturnMaxMinMomentXXbase(i2, Mx1, Mx2, fpil.MyPile.MyRes.StressPoints(i2))
+                    fpil.MyPile.ReturnMaxMinMomentXXbase(i2, Mx1, Mx2, fpil.MyPile.MyRes.StressPoints(i2), False)
                     PileCapPileSummary.Mxmax = Math.Max(PileCapPileSummary.Mxmax, Math.Max(Math.Abs(Mx1), Math.Abs(Mx2)))
                     StageCapSummary(i2).Mxmax = Math.Max(StageCapSummary(i2).Mxmax, Math.Max(Math.Abs(Mx1), Math.Abs(Mx2)))
 
@@ -90,7 +90,7 @@ Partial Public Module MOD_PileCapResults
                     StageCapSummary(i2).Mmax = Math.Max(StageCapSummary(i2).Mmax, Mmax)
 
 
-                    fpil.MyPile.ReturnMaxMinMomentYY(i2, My1, My2, fpil.MyPile.MyRes.StressPoints(i2))
+                    fpil.MyPile.ReturnMaxMinMomentYY(i2, My1, My2, fpil.MyPile.MyRes.StressPoints(i2), False)
                     PileCapPileSummary.Mymax = Math.Max(PileCapPileSummary.Mymax, Math.Max(Math.Abs(My1), Math.Abs(My2)))
                     StageCapSummary(i2).Mymax = Math.Max(StageCapSummary(i2).Mymax, Math.Max(Math.Abs(My1), Math.Abs(My2)))
 
@@ -106,7 +106,7 @@ Partial Public Module MOD_PileCapResults
                     StageCapSummary(i2).MyMaxCap = Math.Max(StageCapSummary(i2).MyMaxCap, Math.Max(Math.Abs(My1), Math.Abs(My2)))
 
 
-                    fpil.MyPile.ReturnMaxMinShear(i2, Vx1, Vx2, fpil.MyPile.MyRes.StressPoints(i2))
+                    fpil.MyPile.ReturnMaxMinShear(i2, Vx1, Vx2, fpil.MyPile.MyRes.StressPoints(i2), False)
                     PileCapPileSummary.Vxmax = Math.Max(PileCapPileSummary.Vxmax, Math.Max(Math.Abs(Vx1), Math.Abs(Vx2)))
                     StageCapSummary(i2).Vxmax = Math.Max(StageCapSummary(i2).Vxmax, Math.Max(Math.Abs(Vx1), Math.Abs(Vx2)))
 
@@ -115,7 +115,7 @@ Partial Public Module MOD_PileCapResults
                     PileCapPileSummary.Vymax = Math.Max(PileCapPileSummary.Vymax, Math.Max(Math.Abs(Vy1), Math.Abs(Vy2)))
                     StageCapSummary(i2).Vymax = Math.Max(StageCapSummary(i2).Vymax, Math.Max(Math.Abs(Vy1), Math.Abs(Vy2)))
 
-                    fpil.MyPile.ReturnMaxMinP(i2, Pmax, Pmin, fpil.MyPile.MyRes.StressPoints(i2))
+                    fpil.MyPile.ReturnMaxMinP(i2, Pmax, Pmin, fpil.MyPile.MyRes.StressPoints(i2), False)
                     ' The group Pmax is the largest axial magnitude, whether tension or
                     ' compression.
                     PileCapPileSummary.Pmax = Math.Max(PileCapPileSummary.Pmax, Math.Max(Math.Abs(Pmax), Math.Abs(Pmin)))

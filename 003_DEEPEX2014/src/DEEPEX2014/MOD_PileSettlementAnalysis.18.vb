@@ -38,7 +38,7 @@ Partial Module MOD_PileSettlementAnalysis
             Dim StagIndex As Integer = Math.Min(MyN, DS1.GetNumberOfStages())
             Dim TL As Integer = LayerIndexAtEL(MyB, P.Z)
 
-            S1 = SoilAt_AdjustForStagingAndCodes(StagIndex, P.Z, DS1, MyB, MySoils(TL), tempUserCode, , , False, P3)
+            S1 = SoilAt_AdjustForStagingAndCodes(StagIndex, P.Z, DS1, MyB, MySoils(TL), tempUserCode, False, False, False, P3)
             ' OCR is taken from the boring layer only when TL is above zero.
             If TL > 0 Then S1.OCR = MyB.MyLayers(TL).OCR
             gw = WaterGW(DS1)

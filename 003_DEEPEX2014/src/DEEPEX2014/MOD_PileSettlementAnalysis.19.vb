@@ -58,12 +58,12 @@ Namespace DEEPEX2014
 
 #Region "Find Soil Average Shear Strength from the surrounding boring data"
                 'soil and shear strength in the vicinity 
-                MyS = ModMain.SoilAt_XYZ(MyN, P.X, P.Z, DS1, MyB, MySoils, tempUserCode,, UseCustomLineMode,,, P3.Slabs, P3)
+                MyS = ModMain.SoilAt_XYZ(MyN, P.X, P.Z, DS1, MyB, MySoils, tempUserCode, False, UseCustomLineMode, False, False, P3.Slabs, P3)
 
                 i = ModBorings.LayerIndexAtEL(MyB, P.Z)
                 ' Replaces the soil from SoilAt_XYZ with the boring layer at the tip depth,
                 ' adjusted for staging and codes.
-                MyS = ModMain.SoilAt_AdjustForStagingAndCodes(TotNstages, P.Z, DS1, MyB, MySoils(i), tempUserCode,,,, P3)
+                MyS = ModMain.SoilAt_AdjustForStagingAndCodes(TotNstages, P.Z, DS1, MyB, MySoils(i), tempUserCode, False, False, False, P3)
                 ' Layer OCR is copied only for index above zero.
                 If i > 0 Then MyS.OCR = MyB.MyLayers(i).OCR
 

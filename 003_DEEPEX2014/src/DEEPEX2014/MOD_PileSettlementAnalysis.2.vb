@@ -177,7 +177,7 @@ Partial Module MOD_PileSettlementAnalysis
 
             ' The soil found at the tip feeds the bearing safety factor below, so the tip
             ' coordinates must be computed first.
-            Dim MySoil As Soil = SoilAt_XYZ(MyN, PX, PZ, DS, MyB, MySoils, GS, , DS.UseCustomLineMode, , , P3.Slabs, P3)
+            Dim MySoil As Soil = SoilAt_XYZ(MyN, PX, PZ, DS, MyB, MySoils, GS, False, DS.UseCustomLineMode, False, False, P3.Slabs, P3)
 
             Dim IsTens As Boolean = False
             If RES.Fx(MyN) < 0 Then IsTens = True

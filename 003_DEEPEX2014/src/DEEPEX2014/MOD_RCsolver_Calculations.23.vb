@@ -71,7 +71,7 @@ Partial Module MOD_RCsolver_Calculations
 
             Ag_ = TEMPsection.A
             vc_ = TEMPsection.Return_ACI_pw(AcrossFlex)
-            Asw_ = Return_Asw(TEMPsection, , MyGeneralInfo, MyXML)
+            Asw_ = Return_Asw(TEMPsection, "", MyGeneralInfo, MyXML)
 
 
             ' vc_ is the ratio from Return_ACI_pw. When it is 0 the steel area is zeroed, so Vs_
@@ -205,7 +205,7 @@ label_LR_13_5_82_C:
         ByVal MyU As Integer, ByRef Smax1 As Double, ByRef MeetsSmax As Boolean, ByRef CC As ConcreteCode, ByVal Nu As Double, ByRef OptionIncludeAxial As Boolean, ByRef MyXML As MyXML_Result, ByRef MyI As ProjectInformation) As Double
             Dim LaxialEstimate, LTF As Double
             Dim deckDepth As Double = Project3D.RebarSteel(0).E
-            Dim Beff As Double = Return_Asw(CE, , MyI, MyXML)
+            Dim Beff As Double = Return_Asw(CE, "", MyI, MyXML)
             Dim COL_AV, COL_FIv, COL_SA, COL_LX, COL_LV As Double
             Dim tCAP As Double
             Dim Ve As Double
@@ -292,7 +292,7 @@ label_LR_13_5_82_C:
             b = CE.Sv
             Aa = ACI_ReturnConcreteShearArea(CE, True, MyXML, OptLookAtBot, MyI)
             Ac = CE.Tw
-            c = Return_Asw(CE, , MyI, MyXML)
+            c = Return_Asw(CE, "", MyI, MyXML)
             'Shear due to transverse rebar
             Vs_ci = ACI_Shear_ResistanceSteel(CC.Fv, c, CE.Fy, b, d_t, MyXML, MyI)
             ' Each AREMA edition has its own minimum-area rule; every other code uses ACI_AvMin.

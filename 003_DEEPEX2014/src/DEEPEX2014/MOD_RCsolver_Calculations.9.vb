@@ -51,7 +51,7 @@ Partial Module MOD_RCsolver_Calculations
 
             Dim Theta As Double
 
-            Theta = MyCE.Theta()
+            Theta = MyCE.Theta
             ' MyCE.Theta() is in degrees. It is converted before clamping because the limits below
             ' are also in radians.
             Theta *= Math.PI / 180 'radians

@@ -604,7 +604,7 @@ Partial Module MOD_RT_WALL
         Dim numofshrink As Integer
         Dim ShrkAs As Double
 
-        Area = Mod_Math.Region_Area(R.x, R.y)
+        Area = Mod_Math.Region_Area(R.x, R.y, True)
         ' The area is scaled by the square of the length factor, so 2.0 with a factor of 12 gives
         ' 288.
         Area *= ConversionFactor ^ 2

@@ -34,7 +34,7 @@ Partial Module MOD_RT_WALL
             yWater = Math.Min(DS.Staging(Windex).S(MyN).Water.Z, DS.Staging(Windex).S(MyN).Water.Zexc)
         End If
 
-        For Each e In R.InfillZones
+        For Each e As InfillZone In R.InfillZones
             ' An exception skips only this zone; later zones still draw.
             Try
                 Dim k As Integer = e.pts.Count - 1
@@ -139,7 +139,7 @@ Partial Module MOD_RT_WALL
     Public Sub Draw_RetainingDrainageGalleries(ByRef g As Graphics, ByRef MyG As GraphSetting, Xo As Integer, Yo As Integer, _
                                                R As RT_Wall, xWALL As Double)
 
-        For Each e In R.Galleries
+        For Each e As DrainageGallery In R.Galleries
             ' Width and height are scaled separately, so the gallery is drawn as an ellipse when
             ' ScaleX and ScaleY differ.
             Dim mysx As Integer = CInt(MyG.ScaleX * e.r * 2)

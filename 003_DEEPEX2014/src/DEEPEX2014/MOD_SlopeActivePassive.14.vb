@@ -33,8 +33,8 @@ Partial Module MOD_SlopeActivePassive
                 MyCFS(J).IncludeNailsInRes = IncludeNailsInRes
                 MyCFS(J).MyRS_Side = RS_Side
                 MyCFS(J).SearchAlgorithm = SearchAlgorithm
-                ' The fresh MySurface from above is passed in for the search to fill. The two
-                ' empty arguments keep their defaults.
+                ' The fresh MySurface from above is passed in for the search to fill. No custom
+                ' surface and no scratch record are used.
                 MyCFS(J).AnalyzePassiveSurfaceAutoIterationWithAlgorithmSelection(MyN,
                                                                   DS,
                                                                   MyB,
@@ -45,7 +45,7 @@ Partial Module MOD_SlopeActivePassive
                                                                   OptAllowTensionCrack,
                                                                   OptRefreshForm,
                                                                   RS_Side,
-                                                                  OptUseEQK,,,
+                                                                  OptUseEQK, False, Nothing, False,
                                                                   P3, Windex)
             Next
 

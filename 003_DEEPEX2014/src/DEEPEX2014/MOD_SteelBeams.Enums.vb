@@ -51,6 +51,11 @@ Partial Module MOD_SteelBeams
             WIDE_FLANGE
             HSS
             STEELBEAM_CHANNEL
+            ' SteelBeam.Type codes as the CAD section drawing names them (I profile, pipe, hollow box, channel).
+            IPE = 0
+            hollowRound = 1
+            box = 2
+            edgeBar = 3
         End Enum
         Public Enum BeamType
             Hpile

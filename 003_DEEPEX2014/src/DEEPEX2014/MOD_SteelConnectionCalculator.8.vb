@@ -544,28 +544,28 @@ Partial Module MOD_SteelConnectionCalculator
             ' an unmatched type also gives 0. Example for A325X at fv 20: √(8100 − 900) = 84.9,
             ' and ×0.75 gives 63.6 ksi.
             Select Case MyType
-                Case BT.A325X
+                Case MOD_Bolts.Bolt.Type_A325X
                     T = Math.Pow(90, 2) - 2.25 * Math.Pow(MyShearStress, 2)
                     If T >= 0 Then
                         T = T ^ 0.5
                     Else
                         T = 0
                     End If
-                Case BT.A490X
+                Case MOD_Bolts.Bolt.Type_A490X
                     T = Math.Pow(113, 2) - 2.27 * Math.Pow(MyShearStress, 2)
                     If T >= 0 Then
                         T = T ^ 0.5
                     Else
                         T = 0
                     End If
-                Case BT.A325N
+                Case MOD_Bolts.Bolt.Type_A325N
                     T = Math.Pow(90, 2) - 3.25 * Math.Pow(MyShearStress, 2)
                     If T >= 0 Then
                         T = T ^ 0.5
                     Else
                         T = 0
                     End If
-                Case BT.A490N
+                Case MOD_Bolts.Bolt.Type_A490N
                     T = Math.Pow(113, 2) - 3.54 * Math.Pow(MyShearStress, 2)
                     If T >= 0 Then
                         T = T ^ 0.5
@@ -582,13 +582,13 @@ Partial Module MOD_SteelConnectionCalculator
             ' An unmatched type leaves T at 0, so the allowable is 0. Example for A325N: 48·0.75 =
             ' 36 ksi.
             Select Case MyType
-                Case BT.A325X
+                Case MOD_Bolts.Bolt.Type_A325X
                     T = 60
-                Case BT.A490X
+                Case MOD_Bolts.Bolt.Type_A490X
                     T = 75
-                Case BT.A325N
+                Case MOD_Bolts.Bolt.Type_A325N
                     T = 48
-                Case BT.A490N
+                Case MOD_Bolts.Bolt.Type_A490N
                     T = 60
             End Select
             FShearBoltLRFD = T * MyFreduction 'Phi = 0.75

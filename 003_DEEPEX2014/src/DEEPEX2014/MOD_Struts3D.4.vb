@@ -74,7 +74,7 @@ Partial Module MOD_Struts3D
                         End If
                         WaleWidth1 = WLS(WL1_Index).Return_MyPlanWidth(P3.WaleSections, P3.HydraulicWalers, WLS(WL1_Index).WL_Index, P3, True)
 
-                        If WLS(WL1_Index).IsCapBeam() = True Then
+                        If WLS(WL1_Index).IsCapBeam = True Then
                             'find wall segment containing wale segment
                             Dim MYWP As WallPerimeter = P3.WallPerimeters(WLS(WL1_Index).WP_Index)
                             Dim WaleN1 As Integer = WLS(WL1_Index).N1
@@ -126,7 +126,7 @@ Partial Module MOD_Struts3D
                                     EE = ARR(0).Clone(False)
                                 End If
                                 WaleWidth2 = WLS(WL2_Index).Return_MyPlanWidth(P3.WaleSections, P3.HydraulicWalers, WLS(WL2_Index).WL_Index, P3, True)
-                                If WLS(WL2_Index).IsCapBeam() = True Then
+                                If WLS(WL2_Index).IsCapBeam = True Then
                                     'find wall segment containing wale segment
                                     'wall section
                                     Dim MYWP As WallPerimeter = P3.WallPerimeters(WLS(WL2_Index).WP_Index)

@@ -664,9 +664,9 @@ Partial Public Module MOD_Surcharges
                 For i = 0 To Vertices.Count - 1
                     ' Cut points are turned about the section origin by THETArad so that their x
                     ' gives the position along the section.
-                    Vertices(i).move(-Xint, -Yint)
+                    Vertices(i).move(-Xint, -Yint, 0)
                     Vertices(i).rotateRad(THETArad)
-                    Vertices(i).move(Xint, Yint)
+                    Vertices(i).move(Xint, Yint, 0)
                     a(i) = Vertices(i).x
                 Next
                 ' Only the end values are compared, so the cut points are taken to be already in

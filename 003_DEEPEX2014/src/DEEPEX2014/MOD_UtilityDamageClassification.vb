@@ -720,7 +720,7 @@ NXT:
             Dim MyN As New UtilityDamageProfile
             MyN.DiamLim = DiamLim
             MyN.TAG = TAG
-            For Each e In Sets
+            For Each e As UtilityDamageProfileSet In Sets
                 MyN.Sets.Add(e.Clone)
             Next
             Return MyN

@@ -20,7 +20,7 @@ Partial Module MOD_WallPerimeters
             Dim V_End As NODE = GetEndVertexDX(P3.NODES, P3.NODES_VAR, True)
 
             Dim StartZwall As Double = V_Start.Z
-            Dim DXseg As List(Of DeepExLink.Vertex) = P3.DxLinkWrap.GetSegmentReferencePoints(Tag, Nothing, False, StartZwall)
+            Dim DXseg As List(Of DeepExLink.Vertex) = P3.DxLinkWrap.GetSegmentReferencePoints(Tag, Nothing, False, StartZwall, False)
 
             ' Each reference point is shifted back along the wall by its section's draw offset X.
             ' Only points that have a matching item (i <= maxi) and a section found by tag are
@@ -201,12 +201,12 @@ Partial Module MOD_WallPerimeters
             Find_NodeBetweenNodes(N1, N2, XDx, outP, False)
             Dim StartZwall As Double = N1.Z
 
-            Dim DXseg As List(Of DeepExLink.Vertex) = P3.DxLinkWrap.GetSegmentReferencePoints(Tag, Nothing, False, StartZwall)
+            Dim DXseg As List(Of DeepExLink.Vertex) = P3.DxLinkWrap.GetSegmentReferencePoints(Tag, Nothing, False, StartZwall, False)
             ' If the link returns no reference points, the project is reinitialized once and the
             ' call is retried.
             If DXseg Is Nothing Then
                 P3.InitializeFromProject()
-                DXseg = P3.DxLinkWrap.GetSegmentReferencePoints(Tag, Nothing, False, StartZwall)
+                DXseg = P3.DxLinkWrap.GetSegmentReferencePoints(Tag, Nothing, False, StartZwall, False)
             End If
 
             For i As Integer = 0 To wx.ItemList.Count - 1

@@ -134,7 +134,7 @@ Partial Module MOD_Walls
                 ' The angle is computed only when Mtot is non-zero. A zero resultant skips the
                 ' biaxial check.
                 If Mtot <> 0 Then
-                    theta = FindAnglefromX(MyW.M(j, MyN), MyW.MYY(j, MyN))
+                    theta = FindAnglefromX(MyW.M(j, MyN), MyW.MYY(j, MyN), 0, 0)
                     ' Capacity along the load direction, interpolated on an ellipse between the
                     ' two axis capacities. theta=0 gives Myrl and theta=90° gives MyrlY.
                     ssl = Math.Sqrt((Myrl ^ 2) * Math.Abs(Math.Cos(theta)) ^ 2 + (MyrlY ^ 2) * Math.Abs(Math.Sin(theta)) ^ 2)

@@ -147,7 +147,7 @@ Partial Module MOD_Walls
                                     ' A rigid constraint uses the slab's vertical reaction instead
                                     ' of Fx and the angle. It always reads ProjectInfo from
                                     ' DesignSections(0).
-                                    Dim MyRigR As Double = SlabSupportVerticalReaction(MySP(j), MyN,,, P3.DesignSections(0).ProjectInfo, P3.Slabs, P3.Concrete)
+                                    Dim MyRigR As Double = SlabSupportVerticalReaction(MySP(j), MyN, 1.0, 1.0, P3.DesignSections(0).ProjectInfo, P3.Slabs, P3.Concrete)
                                     '----------------------------------
                                     'VERICAL REACTION AMPLIFIED TO THE WALL SPACE
                                     Fsupport = MyRigR

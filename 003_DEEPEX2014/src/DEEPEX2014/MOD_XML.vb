@@ -622,7 +622,7 @@ Module MOD_XML
                 Case "Npoints"
                     ni = CInt(xL.InnerText)
                 Case "Point"
-                    s.Add(New NODE_VAR)
+                    s.Add(New NODE_VAR(False))
                     i = s.Count - 1
                     For Each xP As Xml.XmlNode In xL.ChildNodes
                         Select Case xP.LocalName

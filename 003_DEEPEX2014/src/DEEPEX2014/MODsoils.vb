@@ -282,7 +282,7 @@ Partial Public Module MODsoils
                         Dim beta As Double = (1 - meanScaled) * ((meanScaled * (1 - meanScaled) / variance) - 1)
 
                         If alpha > 0 And beta > 0 Then
-                            generatedValue = MOD_Statistics.GetBetaScaled(alpha, beta, lowerLimit, upperLimit)
+                            generatedValue = MOD_Statistics.GetBetaScaled(alpha, beta, lowerLimit, upperLimit, False, 0, 0)
                         Else
                             generatedValue = MOD_Statistics.GetGausse(meanValue, stdValue, True, lowerLimit, upperLimit)
                         End If

@@ -17,7 +17,7 @@ Partial Module MODwater
     ''' place on the grid. In each case every weight is divided by the same sumKDL, so the weights
     ''' add up to 1.
     ''' </summary>
-    Sub Set_StandardGWTboundary(ByRef Pw(,) As GroundWaterPoint, iX As Integer, jY As Integer, MyCase As Integer)
+    Sub Set_StandardGWTboundary(ByRef Pw(,) As GroundWaterPoint, iX As Integer, jY As Integer, Optional MyCase As Integer = 0)
         ' MyCase = 0 : Surround point (iX,jY) ==> 4 directions
         ' MyCase = 1 : ==> 3 directions
         ' MyCase = 2 : ==> 3 directions

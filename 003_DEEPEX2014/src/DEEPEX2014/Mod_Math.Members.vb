@@ -125,6 +125,10 @@ Partial Module Mod_Math
         Dim t As Double = ((x - x1) * dx + (y - y1) * dy) / L2
         xP = x1 + t * dx : yP = y1 + t * dy
     End Sub
+    ''' <summary>The same, for the line through (x1, y1) at angleRad from the x axis.</summary>
+    Sub Projection_PointToLine(ByVal x1 As Double, ByVal y1 As Double, ByVal angleRad As Double, ByVal x As Double, ByVal y As Double, ByRef xP As Double, ByRef yP As Double)
+        Projection_PointToLine(x1, y1, x1 + Math.Cos(angleRad), y1 + Math.Sin(angleRad), x, y, xP, yP)
+    End Sub
 
     ''' <summary>Drops each point equal to the one before it.</summary>
     Sub PointListRemoveSequentialDuplicates(ByRef L As List(Of Dpoint))
@@ -186,9 +190,9 @@ Partial Module Mod_Math
             Dim t As Double = (qx * ey - qy * ex) / den
             Dim s As Double = (qx * dy - qy * dx) / den
             If t >= 0 AndAlso s >= 0 AndAlso s <= 1 Then
-                Dim N As New MOD_NodeClass.NODE(False)
-                N.X = P.X + t * dx : N.Y = P.Y + t * dy
-                L.Add(N)
+                Dim NP As New MOD_NodeClass.NODE(False)
+                NP.X = P.X + t * dx : NP.Y = P.Y + t * dy
+                L.Add(NP)
             End If
         Next
         Return L

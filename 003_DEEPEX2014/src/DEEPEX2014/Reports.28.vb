@@ -115,7 +115,7 @@ Namespace DEEPEX2014
                         Dim scale As Double = ScaleX * Project3D.GeneralInfo.ConvDX
                         ' Draws against the first design section in the project.
                         WB.DrawBase(G, Graph, scale, ScaleX, , , MyW, Project3D.DesignSections(0))
-                        XRB.addImage(, Image)
+                        XRB.addImage(0, Image)
                     Catch ex As Exception
 
                     End Try
@@ -138,7 +138,7 @@ Namespace DEEPEX2014
                     Dim headerLine1 As XRLabel = XRB.addLine(SECTION_TITLE_LEFT, 600, ReportContent.getBlock("WaleBeams", "title"), Reports.SubReport.SECTION_TITLE_FONT)
                     headerLine1.Borders = BorderSide.Bottom : headerLine1.BorderWidth = 2 : XRB.addSpace(4) : XRB.addLines(0, ReportContent.getBlock("WaleBeams", "text"), Reports.SubReport.SECTION_TEXT_FONT)
                     For i As Integer = 0 To DS.WaleBeams.Count - 1
-                        XRB.addSubreport(, WaleBeamReport(DS.WaleBeams(i), DS))
+                        XRB.addSubreport(0, WaleBeamReport(DS.WaleBeams(i), DS))
                         ' The break after the last beam puts the legend on a page of its own.
                         XRB.addSpace(8) : XRB.addPageBreak()
                     Next

@@ -233,8 +233,8 @@ Namespace DEEPEX2014
             '/////FILL DA PATH (INCLUDED PASSED polygon in Draw Path for spolygon)
             Dim PolygonGraphic As New Drawing2D.GraphicsPath
             For i = 1 To vertex.Count - 1
-                PolygonGraphic.AddLine(Xo + (vertex(i).x - MyG.Left) * SCL, Yo + (MyG.Top - vertex(i).y) * SCL,
-                                    Xo + (vertex(vertex(i).linkNext).x - MyG.Left) * SCL, Yo + (MyG.Top - vertex(vertex(i).linkNext).y) * SCL)
+                PolygonGraphic.AddLine(CSng(Xo + (vertex(i).x - MyG.Left) * SCL), CSng(Yo + (MyG.Top - vertex(i).y) * SCL),
+                                    CSng(Xo + (vertex(vertex(i).linkNext).x - MyG.Left) * SCL), CSng(Yo + (MyG.Top - vertex(vertex(i).linkNext).y) * SCL))
 
             Next
             'FILL POLYGON PATH
@@ -268,8 +268,8 @@ Namespace DEEPEX2014
             '/////FILL DA PATH (INCLUDED PASSED polygon in Draw Path for spolygon)
             Dim PolygonGraphic As New Drawing2D.GraphicsPath
             For i = 1 To vertex.Count - 1
-                PolygonGraphic.AddLine(Xo + (vertex(i).x * SCLR + Xref - MyG.Left) * SCL, Yo + (MyG.Top - (vertex(i).y * SCLR + Yref)) * SCL,
-                                    Xo + (vertex(vertex(i).linkNext).x * SCLR + Xref - MyG.Left) * SCL, Yo + (MyG.Top - (vertex(vertex(i).linkNext).y * SCLR + Yref)) * SCL)
+                PolygonGraphic.AddLine(CSng(Xo + (vertex(i).x * SCLR + Xref - MyG.Left) * SCL), CSng(Yo + (MyG.Top - (vertex(i).y * SCLR + Yref)) * SCL),
+                                    CSng(Xo + (vertex(vertex(i).linkNext).x * SCLR + Xref - MyG.Left) * SCL), CSng(Yo + (MyG.Top - (vertex(vertex(i).linkNext).y * SCLR + Yref)) * SCL))
 
             Next
             'FILL POLYGON PATH
@@ -296,8 +296,8 @@ Namespace DEEPEX2014
             '/////FILL DA PATH (INCLUDED PASSED polygon in Draw Path for spolygon)
             Dim PolygonGraphic As New Drawing2D.GraphicsPath
             For i = 1 To vertex.Count - 1
-                PolygonGraphic.AddLine(Xo + (vertex(i).x * SCLR + Xref - MyG.Xmin) * SCL, Yo + (MyG.Ymax - (vertex(i).y * SCLR + Yref)) * SCL,
-                                    Xo + (vertex(vertex(i).linkNext).x * SCLR + Xref - MyG.Xmin) * SCL, Yo + (MyG.Ymax - (vertex(vertex(i).linkNext).y * SCLR + Yref)) * SCL)
+                PolygonGraphic.AddLine(CSng(Xo + (vertex(i).x * SCLR + Xref - MyG.Xmin) * SCL), CSng(Yo + (MyG.Ymax - (vertex(i).y * SCLR + Yref)) * SCL),
+                                    CSng(Xo + (vertex(vertex(i).linkNext).x * SCLR + Xref - MyG.Xmin) * SCL), CSng(Yo + (MyG.Ymax - (vertex(vertex(i).linkNext).y * SCLR + Yref)) * SCL))
 
             Next
             'FILL POLYGON PATH

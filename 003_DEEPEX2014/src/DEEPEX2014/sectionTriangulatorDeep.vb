@@ -43,7 +43,7 @@ Namespace DEEPEX2014
                     prLeft = New calnotoCad.sPolylineType("LEFT_SURFACE", "ByLayer")
                     ' Vertices are 2D section points with Y as elevation, so z is always 0.
                     For Each dP In .Staging(0).S(j).SurfaceL
-                        prLeft.addVertex(p:=New calnotoCad.sVertexType(dP.X, dP.Y, 0.0#))
+                        prLeft.addVertex(New calnotoCad.sVertexType(dP.X, dP.Y, 0.0#))
                     Next dP
                     trigen.surfacesLeft.Add(prLeft)
 
@@ -51,7 +51,7 @@ Namespace DEEPEX2014
                     ' The middle surface is built from the right surface of staging 0, which is
                     ' the left wall's staging.
                     For Each dP In .Staging(0).S(j).SurfaceR
-                        prMid.addVertex(p:=New calnotoCad.sVertexType(dP.X, dP.Y, 0.0#))
+                        prMid.addVertex(New calnotoCad.sVertexType(dP.X, dP.Y, 0.0#))
                     Next dP
                     trigen.surfacesMid.Add(prMid)
 
@@ -63,7 +63,7 @@ Namespace DEEPEX2014
                         ' Its either null or defined
                         ' even if not all stages have right surface,we define the rightPolyline
                         For Each dP In .Staging(1).S(j).SurfaceR
-                            prRight.addVertex(p:=New calnotoCad.sVertexType(dP.X, dP.Y, 0.0#))
+                            prRight.addVertex(New calnotoCad.sVertexType(dP.X, dP.Y, 0.0#))
                         Next dP
                         trigen.surfacesRight.Add(prRight)
                     End If

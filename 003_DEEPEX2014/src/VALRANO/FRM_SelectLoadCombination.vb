@@ -13,7 +13,7 @@ Public Class FRM_SelectLoadCombination
     End Sub
 
     Private Sub InitFormLocale()
-        Call InitFormLocale(Me)
+        Call MOD_Localization.InitFormLocale(Me)
     End Sub
 
     Public Sub New(ByVal nDES As Integer)

@@ -34,7 +34,7 @@ Public Module MOD_BatchTesting
             ' determine number of files
             i0 = -1
             ' This only counts the files. An empty array leaves FileIndexEnds at -1.
-            For Each E As IO.FileInfo In aryFI
+            For Each E In aryFI
                 i0 += 1
             Next
             FileIndexEnds = i0
@@ -49,7 +49,7 @@ Public Module MOD_BatchTesting
 
             ' populate file names
             FileIndex = -1
-            For Each E As IO.FileInfo In aryFI
+            For Each E In aryFI
                 FileIndex += 1
                 B.FileName(FileIndex) = E.Name
             Next

@@ -571,8 +571,8 @@ Step4:
                         ByRef DS As MOD_DesignSectionClass.DesignSection, ByRef MyST As MOD_StageClass.Stage,
                         ByRef tempUserCode As MOD_SoilCodes.General_SoilCode, ByRef SoilCase1 As Integer,
                         ByRef EchoString As String, ByRef DR_Side As Integer,
-                        ByRef UseStandardFactorB As Boolean, ByRef StandardFactor As Double, ByRef MySpaceS As String,
-                        ByRef OptRecordXML As Boolean, ByRef MyXML As MOD_XmlResults.MyXML_Result) As Double
+                        ByRef UseStandardFactorB As Boolean, ByRef StandardFactor As Double, Optional ByRef MySpaceS As String = "",
+                        Optional ByRef OptRecordXML As Boolean = False, Optional ByRef MyXML As MOD_XmlResults.MyXML_Result = Nothing) As Double
         Dim F As Double = 1.0
         Dim lcNum As Integer = -1
         Dim LF_Favor As Double = 1.0

@@ -500,7 +500,7 @@ Partial Module MOD_Wales3D
             Next
             Return -1
         End Function
-        Public Shared Function ReturnIndexFromMatchingCriteria(ByRef ST3 As List(Of WaleSegment), ByRef WallPerIndex As Integer, ByRef WallSegIndex As Integer, ByRef iWSTART1 As Integer, OptUseElevation As Boolean, ByRef ElevToMatch As Double) As Integer
+        Public Shared Function ReturnIndexFromMatchingCriteria(ByRef ST3 As List(Of WaleSegment), ByRef WallPerIndex As Integer, ByRef WallSegIndex As Integer, ByRef iWSTART1 As Integer, Optional OptUseElevation As Boolean = False, Optional ByRef ElevToMatch As Double = 0) As Integer
             If ST3 Is Nothing Then Return -1
             If ST3.Count = 0 Then Return -1
             ' The search starts at iWSTART1, with negatives treated as 0. Calling again with the

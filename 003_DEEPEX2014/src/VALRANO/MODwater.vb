@@ -454,7 +454,7 @@ Partial Module MODwater
     ''' between wall i and wall i + 1 gets wall i's Zexc. X beyond the last wall gets the last
     ''' wall's Zexc. ReturnGWTindex reports that wall index.
     ''' </summary>
-    Public Function Water_EL(ByRef MyN As Integer, ByRef X As Double, ByRef DS As DesignSection, ByRef ReturnGWTindex As Integer, ByRef STtransient As Stage) As Double
+    Public Function Water_EL(ByRef MyN As Integer, ByRef X As Double, ByRef DS As DesignSection, Optional ByRef ReturnGWTindex As Integer = 0, Optional ByRef STtransient As Stage = Nothing) As Double
         Dim ELW As Double
         Dim i As Integer
         ReturnGWTindex = 0

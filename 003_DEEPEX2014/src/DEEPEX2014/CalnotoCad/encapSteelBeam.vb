@@ -91,7 +91,7 @@ Friend Class encapSteelBeam
         If Not hasEndCut Then
             simpleBlock.addEntity(New slineType(ptOut, pfOut, "0", "ByLayer"), True).layer = layerName
         Else
-            If thisBeam.Type = enumSteelSectionType.hollowRound Then 'return only the edge
+            If thisBeam.Type = MOD_SteelBeams.SteelBeam.enumSteelSectionType.hollowRound Then 'return only the edge
                 Dim midPoint As sVertexType = New slineType(ptOut, pfOut, "0", "ByLayer").getMidPoint
                 Dim lT As New sPolylineType(layerName, "ByLayer")
                 Dim bulge As Double = 0.25
@@ -156,7 +156,7 @@ Friend Class encapSteelBeam
         ' axis.
         Dim w2 As Double
         Select Case thisBeam.Type
-            Case enumSteelSectionType.IPE
+            Case MOD_SteelBeams.SteelBeam.enumSteelSectionType.IPE
                 If thisBeam.IsFlat Then
                     w2 = parentDS.convDXtoBig(thisBeam.tw) / 2.0
                 Else 'then it is T
@@ -166,9 +166,9 @@ Friend Class encapSteelBeam
                     w = "Continuous"
                 End If
 
-            Case enumSteelSectionType.hollowRound
+            Case MOD_SteelBeams.SteelBeam.enumSteelSectionType.hollowRound
                 w2 = D / 2.0 - parentDS.convDXtoBig(thisBeam.tP)
-            Case enumSteelSectionType.box
+            Case MOD_SteelBeams.SteelBeam.enumSteelSectionType.box
                 w2 = D / 2.0 - parentDS.convDXtoBig(thisBeam.tw)
         End Select
 
@@ -177,7 +177,7 @@ Friend Class encapSteelBeam
         ' stationLength holds angles in degrees. Each stripe sits at w2·cos(angle) from the axis.
         ' For example, with w2 = 100 the offsets run from 98.5 at 10° down to 25.9 at 75°.
         Dim stationOffset() As Double = {0.04, 0.057, 0.095, 0.125, 0.1}
-        If thisBeam.Type = enumSteelSectionType.hollowRound Then
+        If thisBeam.Type = MOD_SteelBeams.SteelBeam.enumSteelSectionType.hollowRound Then
             Dim sLAxis As New slineType(pA, pB, layerName, "ByLayer")
             For i As Integer = 0 To stationLength.Length - 1
                 Dim vOsize As Double = w2 * Math.Cos(Math.PI * stationLength(i) / 180.0)
@@ -238,7 +238,7 @@ Friend Class encapSteelBeam
         Dim lo2 As slineType = New slineType(pE, pD, "0", "ByLayer") With {.layer = layerName}
         Dim perpendicular As Boolean = True
         Select Case thisBeam.Type
-            Case enumSteelSectionType.IPE
+            Case MOD_SteelBeams.SteelBeam.enumSteelSectionType.IPE
 
                 ' l03/lo2 are the outer flange faces, l04/l05 the inner faces, l07/l08 the web
                 ' faces and l06/l09 the flange tips. Each inner line is trimmed between a pair of
@@ -262,14 +262,14 @@ Friend Class encapSteelBeam
                 blck.addLine(l09.calcExtendtoMeetLines(l04, l03))
                 blck.addLine(l06.calcExtendtoMeetLines(lo2, l05))
                 blck.addLine(l06.calcExtendtoMeetLines(l04, l03))
-            Case enumSteelSectionType.hollowRound
+            Case MOD_SteelBeams.SteelBeam.enumSteelSectionType.hollowRound
 
                 Dim c1 As sCircleType = New sCircleType(pA, D / 2) With {.layer = layerName}
                 Dim c2 As sCircleType = New sCircleType(pA, D / 2 - tp) With {.layer = layerName}
                 blck.addCircle(c1)
                 blck.addCircle(c2)
 
-            Case enumSteelSectionType.box
+            Case MOD_SteelBeams.SteelBeam.enumSteelSectionType.box
 
                 ' The box uses tw as its wall thickness on all four sides.
                 Dim l03 As slineType = lo2.calcOffset(D)
@@ -287,7 +287,7 @@ Friend Class encapSteelBeam
                 blck.addLine(l04.calcExtendtoMeetLines(l09, l06))
                 blck.addLine(l05.calcExtendtoMeetLines(l09, l06))
 
-            Case enumSteelSectionType.edgeBar
+            Case MOD_SteelBeams.SteelBeam.enumSteelSectionType.edgeBar
                 ' l02 runs only from pE to pB, so the edge bar uses half of bf. Its web is the tw
                 ' strip between l08 and l04.
                 Dim l02 As slineType = New slineType(pE, pB, "0", "ByLayer") With {.layer = layerName}

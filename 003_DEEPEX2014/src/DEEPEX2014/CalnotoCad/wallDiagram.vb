@@ -384,7 +384,7 @@ Friend Class wallDiagram
             ' both points coincide, only one vertex is kept and no value labels are added.
             If Not de.hasSingleValue Then
                 Dim p2 As New sVertexType(localIP1.x + coeff * de.valueDown * wScale, localIP1.y + de.elevation, 0)
-                If Not p1.checkCoincidence(p2) Then
+                If Not p1.checkCoincidence(p2, False) Then
                     poly.addVertex(p2)
 
                     Dim lft, rght As sVertexType

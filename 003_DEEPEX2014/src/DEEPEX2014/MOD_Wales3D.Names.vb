@@ -1,0 +1,10 @@
+' Positions the wale segments name and no file held; numbered in order of use.
+Namespace DEEPEX2014
+Partial Module MOD_Wales3D
+    Public Enum GType
+        INSIDE
+        CROWN
+        OUTSIDE
+    End Enum
+End Module
+End Namespace
