@@ -13,7 +13,7 @@ namespace DeepExLink
 
         public Vertex() { }
 
-        public Vertex(double x, double y, double z)
+        public Vertex(double x, double y, double z = 0.0)
         {
             this.x = x;
             this.y = y;

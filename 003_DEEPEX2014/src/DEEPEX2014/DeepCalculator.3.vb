@@ -31,7 +31,7 @@ Partial Module MOD_DeepCalculator
                         '1.0 calculate fluid analysis
                         If (DS.Staging(Windex).S(N).WaveSettings.DesignMethod > 0) Then
                             AnyWaves = True
-                            DS.Staging(Windex).S(N).WaveSettings.CalculateWavePressures(N, DS, Windex, DS.Staging(Windex).S(N).MyXML, MyW, P3, xMode:=True,
+                            DS.Staging(Windex).S(N).WaveSettings.CalculateWavePressures(N, DS, Windex, DS.Staging(Windex).S(N).MyXML, MyW, P3, True,
                                                                                         tempUserCode, tempUserCode.S(0).UseGlobalMultiplierInParatie, tempUserCode.S(0).F_DriveEarth)
                             CalcW = True
                         End If
@@ -39,7 +39,7 @@ Partial Module MOD_DeepCalculator
                         If (DS.Staging(Windex).S(N).FloodSettings.CalculationMode > 0) Then
                             Dim FloodXML As New MyXML_Result
                             MOD_FloodLoads.FloodLoadCalculatorASCE7.CalculateFloodPressuresOnWallSide(DS, N, Windex, MyW, tempUserCode.S(0), P3.WallSections,
-                                                                                                         tempUserCode.S(0).UseGlobalMultiplierInParatie, tempUserCode.S(0).F_DriveEarth, mode:=True, False, FloodXML)
+                                                                                                         tempUserCode.S(0).UseGlobalMultiplierInParatie, tempUserCode.S(0).F_DriveEarth, True, False, FloodXML)
                             AnyWaves = True
                         End If
 

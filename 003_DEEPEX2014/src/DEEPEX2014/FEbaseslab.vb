@@ -194,19 +194,19 @@ Partial Friend Class FEbaseslab
         If Me.wallindex1 > -1 And Not Me.PointAboveWall1 Then
             ' End points become sole nodes only when a wall index exists and the point is not
             ' above the soil surface. CheckForNodesAboveSoil must run first to set those flags.
-            If Me.getWalltype(Me.wallindex1, walls, gravitywalls) = ItemType.wall Then
+            If Me.getWalltype(Me.wallindex1, walls, gravitywalls) = 0 Then
                 p1 = mesh.CheckIfExistingElseNewPoint(Me.xo, Me.yo, meshDensityWall1, True)
                 mesh.AdjustSegmentsDuetoSoleNode(p1)
-            ElseIf Me.getWalltype(Me.wallindex1, walls, gravitywalls) = ItemType.gravitywall Then
+            ElseIf Me.getWalltype(Me.wallindex1, walls, gravitywalls) = 1 Then
                 p1 = mesh.CheckIfExistingElseNewPoint(Me.xo, Me.yo, meshDensityWall1, True)
                 mesh.addSoleNode(p1)
             End If
         End If
         If Me.wallindex2 > -1 And Not Me.PointAboveWall2 Then
-            If Me.getWalltype(Me.wallindex2, walls, gravitywalls) = ItemType.wall Then
+            If Me.getWalltype(Me.wallindex2, walls, gravitywalls) = 0 Then
                 p2 = mesh.CheckIfExistingElseNewPoint(Me.xf, Me.yf, meshDensityWall2, True)
                 mesh.AdjustSegmentsDuetoSoleNode(p2)
-            ElseIf Me.getWalltype(Me.wallindex2, walls, gravitywalls) = ItemType.gravitywall Then
+            ElseIf Me.getWalltype(Me.wallindex2, walls, gravitywalls) = 1 Then
                 p2 = mesh.CheckIfExistingElseNewPoint(Me.xf, Me.yf, meshDensityWall2, True)
                 mesh.addSoleNode(p2)
             End If

@@ -51,7 +51,7 @@ Public Class FEsoilzoneVolume3D
     ''' </summary>
     Public Sub recordStage(ByRef outputFile As IO.StreamWriter, ByVal stg As Integer, ByVal DisableStruct As Boolean)
         If Not MatChange(stg) Then Exit Sub
-        For Each e In volume.volumeElements
+        For Each e As FEquadTetrahedral3D In volume.volumeElements
             outputFile.WriteLine("changeElementMaterial " & e.eleId & " " & SoilIndex(stg) + 1)
         Next
     End Sub

@@ -79,7 +79,7 @@ Public Class FRM_DrawConcreteSection
 
         Dim tempA As Boolean = False
         Dim tempB As Boolean = True
-        DetailSec.Draw(e.Graphics, tempA, tempB, SCL, , , LocalInfo, DetailSec.GRP, CUR_SEC_VIEW)
+        DetailSec.Draw(e.Graphics, tempA, tempB, SCL, 0, 0, LocalInfo, DetailSec.GRP, CUR_SEC_VIEW, False, False)
 
         DetailSec.DrawSelectedDetectionPaths(e.Graphics)
 

@@ -10,12 +10,12 @@ Partial Module MOD_3D_ProjectDraw
     End Enum
     ' Support.Type codes under the names the plan drawing selects on.
     Public Enum SupType
-        Tieback = Support.TYPE_TIEBACK
-        Strut = Support.Type_STRUT
-        Raker = Support.TYPE_RAKER
-        ConcreteSlab = Support.TYPE_SLAB
-        FixedSupport = Support.TYPE_FIXED
-        SpringSupport = Support.TYPE_SPRING
+        Tieback = MOD_Supports.Support.TYPE_TIEBACK
+        Strut = MOD_Supports.Support.Type_STRUT
+        Raker = MOD_Supports.Support.TYPE_RAKER
+        ConcreteSlab = MOD_Supports.Support.TYPE_SLAB
+        FixedSupport = MOD_Supports.Support.TYPE_FIXED
+        SpringSupport = MOD_Supports.Support.TYPE_SPRING
     End Enum
 End Module
 End Namespace

@@ -153,7 +153,7 @@ Partial Module MOD_BIM_JSON_Export
                                 HasConcrete = True
                                 FillConc = New MOD_ConcreteSections.ConcreteSection(0) ' make a new one
 
-                                FillConc.Type = SectionTypes.Square
+                                FillConc.Type = MOD_ConcreteSections.ConcreteSection.Section_Type_Rectangular
                                 FillConc.H = wsec.W * P3.GeneralInfo.ConvLD
                                 FillConc.Name = wsec.Name & "_ConcreteFill"
                                 FillConc.ConcMatIndex = wsec.ConcMatIndex
@@ -165,7 +165,7 @@ Partial Module MOD_BIM_JSON_Export
                                     HasConcrete = True
                                     FillConc = New MOD_ConcreteSections.ConcreteSection(0) ' make a new one
 
-                                    FillConc.Type = SectionTypes.Square
+                                    FillConc.Type = MOD_ConcreteSections.ConcreteSection.Section_Type_Rectangular
                                     FillConc.H = wsec.W * P3.GeneralInfo.ConvLD
                                     FillConc.Name = wsec.Name & "_ConcreteFill"
                                     FillConc.ConcMatIndex = wsec.ConcMatIndex
@@ -209,7 +209,7 @@ Partial Module MOD_BIM_JSON_Export
 
                                 FillConc = New MOD_ConcreteSections.ConcreteSection(0)
 
-                                FillConc.Type = SectionTypes.Square 'drilled cast in place pile wall(assumed)
+                                FillConc.Type = MOD_ConcreteSections.ConcreteSection.Section_Type_Rectangular 'drilled cast in place pile wall(assumed)
                                 FillConc.H = wsec.W * P3.GeneralInfo.ConvLD 'Drilled Pile width in user units
                                 FillConc.Name = wsec.Name
                                 FillConc.ConcMatIndex = wsec.ConcMatIndex
@@ -259,7 +259,7 @@ Partial Module MOD_BIM_JSON_Export
 
                             FillConc = New MOD_ConcreteSections.ConcreteSection(0) ' make a new one
 
-                            FillConc.Type = SectionTypes.Square
+                            FillConc.Type = MOD_ConcreteSections.ConcreteSection.Section_Type_Rectangular
                             FillConc.H = wsec.W * P3.GeneralInfo.ConvLD
                             FillConc.Name = wsec.Name & "_ConcreteFill"
                             FillConc.ConcMatIndex = wsec.ConcMatIndex
@@ -269,7 +269,7 @@ Partial Module MOD_BIM_JSON_Export
 
                             FillConc = New MOD_ConcreteSections.ConcreteSection(0)
 
-                            FillConc.Type = SectionTypes.Square 'cast in place pile wall(assumed)
+                            FillConc.Type = MOD_ConcreteSections.ConcreteSection.Section_Type_Rectangular 'cast in place pile wall(assumed)
                             FillConc.H = wsec.W * P3.GeneralInfo.ConvLD 'secant pile (drilled pile) width in user units
                             FillConc.Name = wsec.Name
                             FillConc.ConcMatIndex = wsec.ConcMatIndex
@@ -300,7 +300,7 @@ Partial Module MOD_BIM_JSON_Export
 
                             FillConc = New MOD_ConcreteSections.ConcreteSection(0) ' make a new one
 
-                            FillConc.Type = SectionTypes.Square
+                            FillConc.Type = MOD_ConcreteSections.ConcreteSection.Section_Type_Rectangular
                             FillConc.H = wsec.W * P3.GeneralInfo.ConvLD
                             FillConc.Name = wsec.Name & "_ConcreteFill"
                             FillConc.ConcMatIndex = wsec.ConcMatIndex
@@ -310,7 +310,7 @@ Partial Module MOD_BIM_JSON_Export
 
                             FillConc = New MOD_ConcreteSections.ConcreteSection(0)
 
-                            FillConc.Type = SectionTypes.Square
+                            FillConc.Type = MOD_ConcreteSections.ConcreteSection.Section_Type_Rectangular
                             FillConc.H = wsec.W * P3.GeneralInfo.ConvLD 'secant pile (drilled pile) width in user units 
                             FillConc.Name = wsec.Name
                             FillConc.ConcMatIndex = wsec.ConcMatIndex
@@ -405,7 +405,7 @@ Partial Module MOD_BIM_JSON_Export
                     ' Create concrete component
                     Dim ConcPanel As New MOD_ConcreteSections.ConcreteSection(0)
 
-                    ConcPanel.Type = SectionTypes.Rectangle
+                    ConcPanel.Type = MOD_ConcreteSections.ConcreteSection.Section_Type_Rectangular
                     ' Both sides of the panel section are set to the wall width.
                     ConcPanel.Bf = wsec.W
                     ConcPanel.H = wsec.W

@@ -1,6 +1,6 @@
 ' Names that the calculator's callers use and no file held. MDrive names the Stage.Drive_PressureMethod
-' codes (labels in MOD_StageClass.ReturnShortDescription and MOD_DesignSectionClass); Soil_Type_enum and
-' SoilTypes the Soil.SoilType codes (0 sand, 1 clay, 2 silt, 3 gravel, 4 IGM, 5 rock, as the CPT general
+' codes (labels in MOD_StageClass.ReturnShortDescription and MOD_DesignSectionClass); Soil_Type_enum the
+' Soil.SoilType codes (0 sand, 1 clay, 2 silt, 3 gravel, 4 IGM, 5 rock, as the CPT general
 ' soil type). Members with no number in any caller are numbered in order.
 Namespace DEEPEX2014
 Partial Module MOD_DeepCalculator
@@ -32,16 +32,6 @@ Partial Module MOD_DeepCalculator
     Public Enum Soil_Type_enum
         cohesive = 1
         rock = 5
-    End Enum
-    Public Enum SoilTypes
-        Clay = 1
-        Rock_Mat = 5
-        STyp_Cv = 1
-        LEFM_ROCK = 5
-        Rock = 5
-        RockMass = 5
-        OpenWater = 6
-        CoH_Soil = 1
     End Enum
 End Module
 End Namespace

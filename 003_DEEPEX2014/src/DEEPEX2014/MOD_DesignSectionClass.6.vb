@@ -493,7 +493,7 @@ jump25:
                     J = P3.Soils.Count - 1
                     ' Soils start at index 1. The entry at 0 is not checked here.
                     For I = 1 To J
-                        If P3.Soils(I).SoilType = SoilClass.Clay Then
+                        If P3.Soils(I).SoilType = soilTypes.Clay Then
                             If P3.Soils(I).MinK < 0.2 Then
                                 If ShowMessageFlag = True Then
 
@@ -555,7 +555,7 @@ jump25:
                         End If
 
                         'Reconcile problems with the Friction angle CV and Peak
-                        If P3.Soils(I).SoilType = SoilClass.Clay Then
+                        If P3.Soils(I).SoilType = soilTypes.Clay Then
                             ATemp = False
                             CheckStrut = False
                             If P3.Soils(I).FRcv = 0 Then
@@ -797,7 +797,7 @@ jump25:
 
                         ' Zero constant-volume coefficients are reported only for clays. Zero peak
                         ' coefficients are reported for every soil. None of these is changed.
-                        If P3.Soils(I).SoilType = SoilClass.Clay Then
+                        If P3.Soils(I).SoilType = soilTypes.Clay Then
                             If P3.Soils(I).KaCV = 0 Then
 
                                 tempECHO = tempECHO & "Soil " & P3.Soils(I).Name & " KaCV= 0 is a clay please change this value." & vbNewLine

@@ -159,7 +159,7 @@ Partial Module MOD_Footings
         ''' </summary>
         Public Sub DrawAllPlanReactions(ByRef g As Graphics, MyN As Integer, ByRef MyG As GraphSetting, Xo As Double, Yo As Double, ByRef LAT_RES As Integer, ByRef MyPEN As Pen, ByRef SCLLOAD As Double, ByRef MyI As ProjectInformation, OptShowLocalReactions As Boolean)
 
-            For Each P In Piles
+            For Each P As FootingPile In Piles
                 Call DrawHelicalPileResults.DrawShearsOnPlan(g, MyN, P.MyPile.MyRes.StressPoints(MyN), MyG, Xo, Yo, P, LAT_RES, MyPEN, SCLLOAD, MyI, OptShowLocalReactions)
             Next
 
@@ -173,7 +173,7 @@ Partial Module MOD_Footings
         Public Function ReturnPlanReactScale(ByRef MyN As Integer) As Double
             Dim Vmax As Double = 0
 
-            For Each P In Piles
+            For Each P As FootingPile In Piles
                 ' Scale sizing uses each pile's first stress point, index 0. Horizontal shear is
                 ' the plan magnitude, so VBOT_XX 30 and VBOT_YY 40 give 50. A quarter of the axial
                 ' force times cos(Angle) is added after the Max, so over several piles that term

@@ -138,7 +138,7 @@ Partial Module MOD_PileSettlementAnalysis
                         QcompPile = ReturnValBetweenLowAveHigh(qMIN, QcompPile, qMax, HA.CPT_fs_PercentToUpper)
                         QcompPile *= P.Ah
 
-                    Case Returns.CPT_Tip_Method.CPTmethod_FHWA_GE8 'fully drained (FHWA/NHI-06/#/58-059)
+                    Case CPT_Tip_Method.CPTmethod_FHWA_GE8 'fully drained (FHWA/NHI-06/#/58-059)
                         Dim CPT_METHOD As New CPT_FHWA_GE8
                         Dim count As Integer = -1
                         For Jnn = index1Start To index2End
@@ -162,7 +162,7 @@ Partial Module MOD_PileSettlementAnalysis
                         QcompPile *= P.Ah
 
 
-                    Case Returns.CPT_Tip_Method.CPTmethod_EC7_TNO 'TNO Method
+                    Case CPT_Tip_Method.CPTmethod_EC7_TNO 'TNO Method
                         Dim CPT_METHOD As New CPT_EC7_Method
                         Dim L2 As Double = P.D * DS1.ProjectInfo.ConvDX
                         Dim D2 As Double = P3.NonHelicalSections.Item(HP.Li(0).NonHelicalIndex).getD
@@ -234,7 +234,7 @@ Partial Module MOD_PileSettlementAnalysis
                         End If
 
 
-                    Case Returns.CPT_Tip_Method.CPTmethod_LCPC_1983_DK 'fully drained (TNO)(Sand/Clay)
+                    Case CPT_Tip_Method.CPTmethod_LCPC_1983_DK 'fully drained (TNO)(Sand/Clay)
                         Dim CPT_METHOD As New CPT_LCPC_Method_1982
 
                         Dim count As Integer = -1
@@ -259,7 +259,7 @@ Partial Module MOD_PileSettlementAnalysis
                         QcompPile = ReturnValBetweenLowAveHigh(qMIN, QcompPile, qMax, HA.CPT_fs_PercentToUpper)
                         QcompPile *= P.Ah
 
-                    Case Returns.CPT_Tip_Method.CPTmethod_ElsamiFellenius_2008 'fully drained
+                    Case CPT_Tip_Method.CPTmethod_ElsamiFellenius_2008 'fully drained
                         Dim CPT_METHOD As New CPT_Elsami_Fellenious_Method
                         'Qu/Ap from Elsami and Fellenius 2008 
 
@@ -344,7 +344,7 @@ Partial Module MOD_PileSettlementAnalysis
                         'The CPTmethod_LPC_CPT_geo3_method_Beringen_DK method considers only the tip resistance corrected - to update the side friction
                         Q1T = Array_FindAverage(M2Back2) * P.Ah
 
-                    Case Returns.CPT_Tip_Method.CPTmethod_FHWA_GE8 'fully drained (FHWA/NHI-06/#/58-059)
+                    Case CPT_Tip_Method.CPTmethod_FHWA_GE8 'fully drained (FHWA/NHI-06/#/58-059)
                         Dim CPT_METHOD As New CPT_FHWA_GE8
                         Dim count As Integer = -1
                         For Jnn = index1Start To index2End
@@ -362,7 +362,7 @@ Partial Module MOD_PileSettlementAnalysis
                     ' When classified CPT data exist, the EC7 method and any method not listed
                     ' give zero tension. The QtensInitial fallback applies only when SBTn is
                     ' missing.
-                    Case Returns.CPT_Tip_Method.CPTmethod_EC7_TNO 'TNO method -not suiteable for tension capacity
+                    Case CPT_Tip_Method.CPTmethod_EC7_TNO 'TNO method -not suiteable for tension capacity
                         Q1T = 0
                     Case Else
                         Q1T = 0

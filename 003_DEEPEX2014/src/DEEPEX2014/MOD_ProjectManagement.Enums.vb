@@ -9,5 +9,15 @@ Partial Module MOD_ProjectManagement
         Units_SI = 1
         UCS = 2
     End Enum
+    ' Wall.WallType codes as the crew pricing names them (soldier piles, sheet shoring, secant CIP
+    ' piles, tangent tremie piles, diaphragm and slurry trench walls), as Set_ACT_WallCrews maps them.
+    Public Enum WTypes
+        ANCLORED = 0
+        SHORING = 1
+        CIP = 2
+        TIP = 3
+        DIAPHRAGM = 4
+        SW = 5
+    End Enum
 End Module
 End Namespace

@@ -1323,13 +1323,13 @@ Public Module MOD_SheetPiles
         ' leaves M unset, so FileOpen raises and L1 only closes the file. Clear has not yet run at
         ' that point, so the box keeps its old items.
         Select Case WTYPE
-            Case ModEnum.WallType.SingleH
+            Case MOD_WallTypeClass.WallTypeClass.TYPE_Combined_SheetPile_SingleH
                 M = ParentDirectory & "TXTdata\SingleHpileCombinedSheetData.txt"
                 DATACOLUMN = 36
-            Case ModEnum.WallType.DoubleH
+            Case MOD_WallTypeClass.WallTypeClass.TYPE_Combined_SheetPile_DoubleH
                 M = ParentDirectory & "TXTdata\DoubleHpileCombinedSheetData.txt"
                 DATACOLUMN = 38
-            Case ModEnum.WallType.CombinedPipe, ModEnum.WallType.PipeAndLagging
+            Case MOD_WallTypeClass.WallTypeClass.TYPE_Combined_SheetPile_Pipes, MOD_WallTypeClass.WallTypeClass.TYPE_Combined_SheetPile_PipeFilledConcrete
                 M = ParentDirectory & "TXTdata\CombinedSheetPipePileData.txt"
                 DATACOLUMN = 2
         End Select

@@ -43,6 +43,11 @@ Partial Module MOD_SteelBeams
         DoubleLip = 6
         T_Shape_StructuralT = 7
         Pipe_Conc_or_Asphalt_Filled = 8
+        ' FRM_Wall compares WallTypeClass.SteelBeamType with these three, so they take that
+        ' catalogue's codes (IsSteelBeamType 1, IsHSSsteelBeamType 5).
+        H_PILE = 1
+        WF = 1
+        HSS = 5
     End Enum
 End Module
 End Namespace

@@ -14,13 +14,13 @@ Partial Public Module MOD_Tunnels
     ''' Any other shape type falls through and leaves GenericSection as it was.
     ''' </summary>
     Friend Sub updategenericsection(ByRef o As TunnelSection)
-        If o.SHAPE_TYPE = TunnelType.HORSESHOE Then
+        If o.SHAPE_TYPE = TunnelSection.SHAPE_HORSESHOE Then
             UpdateHorseSHoeAnalysisSection(o)
-        ElseIf o.SHAPE_TYPE = TunnelType.RECT Then
+        ElseIf o.SHAPE_TYPE = TunnelSection.SHAPE_BOX Then
             UpdateRectAnalysisSection(o)
-        ElseIf o.SHAPE_TYPE = TunnelType.CIRCULAR Then
+        ElseIf o.SHAPE_TYPE = TunnelSection.SHAPE_CIRCULAR Then
             UpdateCircularAnalysisSection(o)
-        ElseIf o.SHAPE_TYPE = TunnelType.OVAL Then
+        ElseIf o.SHAPE_TYPE = TunnelSection.SHAPE_OVAL Then
             UpdateOvalAnalysisSection(o)
         End If
     End Sub

@@ -97,7 +97,7 @@ Partial Module MOD_WaleBeams
         DS.WaleBeams.Add(New WaleBeam("Wale beam " & nbeams, iST, 0, iSUP, DS.GetNumberOfStages, 0.0, 0))
         xpole = DS.Supports(iSUP).X
         Select Case DS.Supports(iSUP).Type
-            Case WallSupport.AnchorLevelData.enumSupportType.Raker
+            Case MOD_Supports.Support.TYPE_RAKER
                 DS.WaleBeams(nbeams).x = DS.Supports(iSUP).X
                 DS.WaleBeams(nbeams).z = DS.Supports(iSUP).Z
                 ' With one wall, or with no end wall recorded (WallIndexEnd < -1), the beam always
@@ -125,7 +125,7 @@ Partial Module MOD_WaleBeams
                         DS.WaleBeams(nbeams).x = DS.Staging(enumWall.RightWall).S(iST).SurfaceR(0).X
                     End If
                 End If
-            Case WallSupport.AnchorLevelData.enumSupportType.Strut, WallSupport.AnchorLevelData.enumSupportType.AxialStrut
+            Case MOD_Supports.Support.Type_STRUT, MOD_Supports.Support.TYPE_SLAB
                 If (DS.UseRightWall = False) Or DS.Supports(iSUP).WallIndexEnd < -1 Then
                     DS.WaleBeams(nbeams).Wallindex = DS.Supports(iSUP).WallIndex
                     DS.Supports(iSUP).WaleBeamIndex = nbeams
@@ -152,7 +152,7 @@ Partial Module MOD_WaleBeams
                     End If
                 End If
             ' Props skip the two-wall test and always take the start wall.
-            Case WallSupport.AnchorLevelData.enumSupportType.Prop
+            Case MOD_Supports.Support.TYPE_FIXED
                 DS.WaleBeams(nbeams).Wallindex = DS.Supports(iSUP).WallIndex
                 DS.Supports(iSUP).WaleBeamIndex = nbeams
                 If (DS.Supports(iSUP).Angle > 90) Then
@@ -165,7 +165,7 @@ Partial Module MOD_WaleBeams
 
 
             ' For anchors and tiebacks, x always comes from the stage surface, whatever the angle.
-            Case WallSupport.AnchorLevelData.enumSupportType.Anchor, WallSupport.AnchorLevelData.enumSupportType.Tieback
+            Case MOD_Supports.Support.TYPE_TIEBACK
                 DS.WaleBeams(nbeams).Wallindex = DS.Supports(iSUP).WallIndex
                 DS.Supports(iSUP).WaleBeamIndex = nbeams
                 If DS.WaleBeams(nbeams).Wallindex = enumWall.LeftWALL Then

@@ -82,5 +82,29 @@ Partial Module MODsoils
     Public Enum Define_p_yCurveMethods
         API
     End Enum
+    ' Soil.SoilType codes under the names the drawings and stage checks compare with, in the order
+    ' of the soil type box (sand, clay, silt, gravel, intermediate geo-material, rock): 1 is the
+    ' clay (cohesive) soil that undrained analysis applies to, 5 rock.
+    Public Enum soilTypes
+        Sand = 0
+        Cohesive = 1
+        Clay = 1
+        CS = 1
+        STyp_Cv = 1
+        Rock = 5
+        CoH_Soil = 1
+        Rock_Mat = 5
+        RockMass = 5
+        LEFM_ROCK = 5
+        OpenWater = 6
+    End Enum
+    ' Stage UndrainedAnalysis settings as AdjustSoilForUndrainedState reads them: 0 drained, 1
+    ' undrained, 2 undrained only for the soils marked undrained, 3 undrained with FRu.
+    Public Enum analysis_modes
+        drained = 0
+        undrained = 1
+        HybridDrainedUndrained = 2
+        DisabledExceptChosen = 3
+    End Enum
 End Module
 End Namespace

@@ -103,7 +103,7 @@ Friend Class TimberCirSec
     Function getMass()
         ' Mass is the full-D area times the timber unit weight, divided by the water unit weight
         ' times ConvG. It ignores taper.
-        Return (Math.PI * D ^ 2 / 4) * Project3D.Timber(TimberId).g / (Project3D.DesignSections(0).Water().g * Project3D.DesignSections(0).ProjectInfo.ConvG)
+        Return (Math.PI * D ^ 2 / 4) * Project3D.Timber(TimberId).g / (Project3D.DesignSections(0).Water(0).g * Project3D.DesignSections(0).ProjectInfo.ConvG)
     End Function
     Public Overrides Function getExternalMaterial()
         Return 2

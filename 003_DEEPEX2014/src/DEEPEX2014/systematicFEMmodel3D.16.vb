@@ -27,7 +27,7 @@ Partial Class systematicFEMmodel3D
         Dim actualPsi As Double = Math.Min(Math.Max(5.0, project.Soils(id).yAngle), project.Soils(id).FR)
         Dim actualc As Double = Math.Max(project.Soils(id).c, MinCohesion) * project.GeneralInfo.ConvC
 
-        If project.Soils(id).SoilType = SoilTypeEnum.sand Then
+        If project.Soils(id).SoilType = soilTypes.Sand Then
             If project.Soils(id).Model = 0 Or project.Soils(id).Model = 2 Then  'mohr coulomb method to be used in the software
                 ' Plain Mohr-Coulomb repeats E in all three stiffness fields and writes m as zero.
                 ' Poisson's ratio is capped at 0.495 on every line except Hoek-Brown.
@@ -49,7 +49,7 @@ Partial Class systematicFEMmodel3D
                 actualPsi = Math.Min(Math.Max(10.0, project.Soils(id).yAngle), project.Soils(id).FR)
                 outputfile.WriteLine("HardeningSmallOpt " & i & " " & project.Soils(id).E & " " & project.Soils(id).rEur * project.Soils(id).E & " " & project.Soils(id).Go & " " & project.Soils(id).g70 & " " & project.Soils(id).m & " " & project.Soils(id).Pref & " " & Math.Min(0.495, project.Soils(id).v) & " " & actualc & " " & project.Soils(id).FR & " " & actualPsi & " " & project.Soils(id).RFhs & " drained ")
             End If
-        ElseIf project.Soils(id).SoilType = SoilTypeEnum.clay Then
+        ElseIf project.Soils(id).SoilType = soilTypes.Clay Then
             If project.Soils(id).IsUndrained Then
                 ' Both values use the capped ratio, so 1 - 2v is at least 0.01. Example: E =
                 ' 10000, v = 0.3 gives 10000 / 3 / 0.4 = 8333.3.
@@ -112,7 +112,7 @@ Partial Class systematicFEMmodel3D
                     outputfile.WriteLine("HardeningSmallOpt " & i & " " & project.Soils(id).E & " " & project.Soils(id).rEur * project.Soils(id).E & " " & project.Soils(id).Go & " " & project.Soils(id).g70 & " " & project.Soils(id).m & " " & project.Soils(id).Pref & " " & Math.Min(0.495, project.Soils(id).v) & " " & actualc & " " & project.Soils(id).FR & " " & actualPsi & " " & project.Soils(id).RFhs & " undrained " & Kun)
                 End If
             End If
-        ElseIf project.Soils(id).SoilType = SoilTypeEnum.rockmass AndAlso project.Soils(id).Model = 4 Then
+        ElseIf project.Soils(id).SoilType = soilTypes.Rock AndAlso project.Soils(id).Model = 4 Then
             Dim Bs As Double
             Dim Bw As Double
             Dim Bx As Double

@@ -4,7 +4,7 @@ Imports ParserExtensions
 Imports STRUT_EXPORT.ModFileIO
 
 Namespace DEEPEX2014
-Partial Public Class systematicInteractor
+Partial Friend Class systematicInteractor
 
     Public TolGeo As Integer = 8
 

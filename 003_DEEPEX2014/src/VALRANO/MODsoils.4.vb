@@ -37,14 +37,14 @@ Partial Module MODsoils
                             If SoilType = 1 Then 'clay
                                 'use undrained condition
                                 Select Case MyDrainedState
-                                    Case models.analysis_modes.drained
+                                    Case analysis_modes.drained
                                         'use c and FR
                                         c = s.c
                                         FR = s.FR
                                     ' When both IsDrained and IsUndrained are set, the undrained
                                     ' check runs second and leaves c = Su, while FR keeps the
                                     ' layer value.
-                                    Case models.analysis_modes.HybridDrainedUndrained
+                                    Case analysis_modes.HybridDrainedUndrained
                                         If IsDrained Then
                                             c = s.c
                                             FR = s.FR
@@ -52,7 +52,7 @@ Partial Module MODsoils
                                         If IsUndrained Then
                                             c = Su
                                         End If
-                                    Case models.analysis_modes.undrained, models.analysis_modes.DisabledExceptChosen
+                                    Case analysis_modes.undrained, analysis_modes.DisabledExceptChosen
                                         c = Su
                                 End Select
                             Else
@@ -170,11 +170,11 @@ Partial Module MODsoils
         ''' </summary>
         Public Function IsUndrainedState(UndrainedAnalysis As Integer) As Boolean
             Select Case UndrainedAnalysis
-                Case models.analysis_modes.drained
+                Case analysis_modes.drained
                     Return False
-                Case models.analysis_modes.undrained
+                Case analysis_modes.undrained
                     Return True
-                Case models.analysis_modes.HybridDrainedUndrained
+                Case analysis_modes.HybridDrainedUndrained
                     If IsUndrained Then Return True
             End Select
             Return False
