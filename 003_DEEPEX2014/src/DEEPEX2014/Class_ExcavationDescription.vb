@@ -142,11 +142,39 @@ Partial Class ExportDeepEX3DtoJSONBIM
     ''' <summary>
     ''' Structure to store the association of a material with a property set
     ''' </summary>
-    Private Structure MaterialAssociationInfo
+    Private Class MaterialAssociationInfo
         Public MaterialId As Integer
         Public PropertySetId As Integer
         Public Material As StructuralMaterial
-    End Structure
+        ' Kind of component the entry was stored for (4 anchors, 8 slabs); 0 for a plain material.
+        Public ComponentType As Integer
+        ' Index into the material list of its own type (Type 0 steel, 1 concrete, 2 rebar, 4 timber).
+        Public ReadOnly Property MaterialIndex As Integer
+            Get
+                Return Material.Index
+            End Get
+        End Property
+        Public ReadOnly Property MatIndex As Integer
+            Get
+                Return Material.Index
+            End Get
+        End Property
+        Public ReadOnly Property SteelMatIndex As Integer
+            Get
+                Return If(Material.Type = 0, Material.Index, -1)
+            End Get
+        End Property
+        Public ReadOnly Property ConcreteMatIndex As Integer
+            Get
+                Return If(Material.Type = 1, Material.Index, -1)
+            End Get
+        End Property
+        Public ReadOnly Property TimberMatIndex As Integer
+            Get
+                Return If(Material.Type = 4, Material.Index, -1)
+            End Get
+        End Property
+    End Class
 
     ''' <summary>
     ''' Structure to store coordinate transformation information for walers

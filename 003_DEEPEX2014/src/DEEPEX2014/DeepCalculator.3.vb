@@ -544,7 +544,7 @@ Partial Module MOD_DeepCalculator
 
             ' The side filter reads DR_Side, so SetDrivingSides must have run before this for the
             ' side to be current.
-            supportlist = DS.ReturnSupportList(Windex, v, MyN, xMode:=True, OnlyFreeSupports:=False, SupportSide:=DS.Staging(Windex).S(MyN).DR_Side)
+            supportlist = DS.ReturnSupportList(Windex, v, MyN, True, False, DS.Staging(Windex).S(MyN).DR_Side)
             If (supportlist.Count = 0) Then Exit Sub
 
 

@@ -675,7 +675,7 @@ SkipClicks:
 
     End Sub
 
-    Private Sub HScrollBar2_ValueChanged(sender As Object, e As ScrollBarValueChangedEventArgs) Handles HScrollBar2.ValueChanged
+    Private Sub HScrollBar2_ValueChanged(sender As Object, e As Elegant.Ui.ScrollBarValueChangedEventArgs) Handles HScrollBar2.ValueChanged
         If IsUpdating Then
             Exit Sub
         End If

@@ -125,7 +125,7 @@ Partial Public Class FormMainNew
             Sliceplane = theFone
             theXf = theFailAng
 
-            Dim Pf_act As Double = modDeepCalculator.Rx_Active(iGWTcur, theProject3D.DesignSections(nSectionCur).Staging(0).Wres, theProject3D.DesignSections(nSectionCur).Water(0, iGWTcur), -1, theEl, theProject3D.DesignSections(nSectionCur).Staging(0).MyWall.X, theFone, theProject3D.DesignSections(nSectionCur).Staging(0).S(iGWTcur), theProject3D.DesignSections(nSectionCur).Staging(0).S(iGWTcur), Project3D.Borings(1), 0, 1, 0, iTTP, theProject3D.DesignSections(nSectionCur).ProjectInfo.UnitSystem, Project3D.Soils, UserSoilCodes(0), theProject3D.DesignSections(nSectionCur), theProject3D.DesignSections(nSectionCur).UseCustomLineMode, theProject3D.DesignSections(nSectionCur).Staging(0).MyWall, Project3D)
+            Dim Pf_act As Double = MOD_DeepCalculator.Rx_Active(iGWTcur, theProject3D.DesignSections(nSectionCur).Staging(0).Wres, theProject3D.DesignSections(nSectionCur).Water(0, iGWTcur), -1, theEl, theProject3D.DesignSections(nSectionCur).Staging(0).MyWall.X, theFone, theProject3D.DesignSections(nSectionCur).Staging(0).S(iGWTcur), theProject3D.DesignSections(nSectionCur).Staging(0).S(iGWTcur), Project3D.Borings(1), 0, 1, 0, iTTP, theProject3D.DesignSections(nSectionCur).ProjectInfo.UnitSystem, Project3D.Soils, UserSoilCodes(0), theProject3D.DesignSections(nSectionCur), theProject3D.DesignSections(nSectionCur).UseCustomLineMode, theProject3D.DesignSections(nSectionCur).Staging(0).MyWall, Project3D)
 
             FFC = Pf_act
             ' F is shown rounded to 3 decimals with a "k" suffix. For example, 12.34567 appears as

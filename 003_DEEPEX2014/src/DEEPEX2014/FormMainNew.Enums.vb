@@ -13,9 +13,6 @@ Public Enum CSMethod
     ManualGrid
     ManualAccurate
 End Enum
-Public Enum modDeepCalculator
-    Rx_Active
-End Enum
 Public Enum CommandDict
     PushConnectSupportToOtherWall
 End Enum

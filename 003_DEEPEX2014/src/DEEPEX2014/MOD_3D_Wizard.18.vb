@@ -142,7 +142,7 @@ maxindexfound:
         ''' design section's supports, on each side whose type is 2. It then rebuilds the surface
         ''' levels from the excavation stages and sets when each strut becomes active.
         ''' </summary>
-        Public Shared Sub GenerateWaleSegmentsEtcForLeftAndRightCuts(ByRef P3 As Project3D_Deep, ByRef iWP As Integer, ByRef iPER As Integer, ByRef iSUR As Integer, ByRef LeftSOEType As Integer, ByRef RightSOEtype As Integer, ByRef ExcWidth As Double, ByRef supELS As List(Of Double), ByRef iSTR1 As Integer)
+        Public Shared Sub GenerateWaleSegmentsEtcForLeftAndRightCuts(ByRef P3 As Project3D_Deep, ByRef iWP As Integer, ByRef iPER As Integer, ByRef iSUR As Integer, ByRef LeftSOEType As Integer, ByRef RightSOEtype As Integer, ByRef ExcWidth As Double, Optional ByRef supELS As List(Of Double) = Nothing, Optional ByRef iSTR1 As Integer = 0)
             Dim MAXZ As Double = Mod_Math.Array_FindMax(P3.Surfaces3D(iSUR).Zuser)
 
             Dim MINZ As Double = Mod_Math.Array_FindMin(P3.Surfaces3D(iSUR).Zuser)

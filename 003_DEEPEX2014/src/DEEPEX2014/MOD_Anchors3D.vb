@@ -919,7 +919,7 @@ Public Module MOD_Anchors3D
 		''' Returns two nodes, the fixed-length start and the anchor end, in that order. The result
 		''' is empty only when a start bracing line cannot be found.
 		''' </summary>
-		Function GetEndNodes(ByRef NN As List(Of NODE), ByRef WS As List(Of WaleSegment), ByRef WP As List(Of WallPerimeter), ByRef THETArad As Double, ByRef DS() As DesignSection, ByRef iOFF As Int32, ByRef tempSP As Double, ByRef MyNode0 As NODE, ByRef P3 As Project3D_Deep) As List(Of NODE)
+		Function GetEndNodes(ByRef NN As List(Of NODE), ByRef WS As List(Of WaleSegment), ByRef WP As List(Of WallPerimeter), ByRef THETArad As Double, ByRef DS() As DesignSection, Optional ByRef iOFF As Int32 = 0, Optional ByRef tempSP As Double = 0, Optional ByRef MyNode0 As NODE = Nothing, Optional ByRef P3 As Project3D_Deep = Nothing) As List(Of NODE)
 			Dim X_ret As New List(Of NODE)
 			Dim xnd(2) As NODE
 			Dim DD, DD1, DD2 As Double
@@ -2565,7 +2565,7 @@ Public Module MOD_Anchors3D
 				Case Else : Return ""
 			End Select
 		End Function
-		Function getEndTagFEM(ByRef getWallSegmentWherePossible As Boolean) As String
+		Function getEndTagFEM(Optional ByRef getWallSegmentWherePossible As Boolean = True) As String
 			Select Case ConnectedAtEndType
 				Case ConnectionType_NOT_DEFINED : Return ""
 				Case ConnectionType_Wale : Return EndWalerTag

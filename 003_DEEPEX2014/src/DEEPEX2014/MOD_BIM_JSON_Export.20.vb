@@ -78,7 +78,7 @@ Partial Module MOD_BIM_JSON_Export
                 Dim materialAssoc As Object = MaterialAssociations.FirstOrDefault(Function(m) m.SteelMatIndex = steelMatIdx)
                 ' A grade is only linked when an IFC material entity with a positive id was
                 ' created for it. Otherwise its wall sections get no association.
-                If materialAssoc.MaterialId > 0 AndAlso wallSectionGroup.Count > 0 Then
+                If materialAssoc?.MaterialId > 0 AndAlso wallSectionGroup.Count > 0 Then
                     ' Build list of wall section references
                     Dim wallSectionRefs = String.Join(",", wallSectionGroup.Select(Function(ws) String.Format("#{0}", ws.WallSectionId)))
 
@@ -112,7 +112,7 @@ Partial Module MOD_BIM_JSON_Export
                 Next
 
                 Dim materialAssoc As Object = MaterialAssociations.FirstOrDefault(Function(m) m.ConcreteMatIndex = concreteMatIdx)
-                If materialAssoc.MaterialId > 0 AndAlso wallSectionGroup.Count > 0 Then
+                If materialAssoc?.MaterialId > 0 AndAlso wallSectionGroup.Count > 0 Then
                     Dim wallSectionRefs = String.Join(",", wallSectionGroup.Select(Function(ws) String.Format("#{0}", ws.WallSectionId)))
                     ' An index past the end of P3.Concrete falls back to the generic name
                     ' "Concrete".
@@ -141,7 +141,7 @@ Partial Module MOD_BIM_JSON_Export
                 Next
 
                 Dim materialAssoc As Object = MaterialAssociations.FirstOrDefault(Function(m) m.TimberMatIndex = timberMatIdx)
-                If materialAssoc.MaterialId > 0 AndAlso wallSectionGroup.Count > 0 Then
+                If materialAssoc?.MaterialId > 0 AndAlso wallSectionGroup.Count > 0 Then
                     Dim wallSectionRefs = String.Join(",", wallSectionGroup.Select(Function(ws) String.Format("#{0}", ws.WallSectionId)))
                     ' An index past the end of P3.Timber falls back to the generic name "Timber".
                     Dim gradeName As String = If(P3.Timber IsNot Nothing AndAlso timberMatIdx < P3.Timber.Length, P3.Timber(timberMatIdx).Name, "Timber")

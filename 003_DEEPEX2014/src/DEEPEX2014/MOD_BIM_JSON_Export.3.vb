@@ -20,7 +20,7 @@ Partial Module MOD_BIM_JSON_Export
 
                 ' Only the concrete association is written. A MaterialId of 0 or less emits
                 ' nothing.
-                If concreteMaterial.MaterialId > 0 Then
+                If concreteMaterial?.MaterialId > 0 Then
                     Dim associationIds = String.Join(",", elementIds.Select(Function(id) $"#{id}"))
                     ' Two entities are written for the same element list, so entityId advances by
                     ' 2 on this path.

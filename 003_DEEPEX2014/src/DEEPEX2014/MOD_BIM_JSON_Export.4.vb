@@ -782,7 +782,7 @@ Partial Module MOD_BIM_JSON_Export
                 Dim materialInfo = MaterialAssociations.FirstOrDefault(Function(m) m.SteelMatIndex = materialIndex)
                 ' Materials without a positive MaterialId get no relations, so their struts stay
                 ' unlinked.
-                If materialInfo.MaterialId > 0 AndAlso strutsWithThisMaterial.Count > 0 Then
+                If materialInfo?.MaterialId > 0 AndAlso strutsWithThisMaterial.Count > 0 Then
                     ' Create array of strut object references (e.g., #53, #54, #55...)
                     Dim strutObjects As String = String.Join(",", strutsWithThisMaterial.Select(Function(s) $"#{s.StrutId}"))
 

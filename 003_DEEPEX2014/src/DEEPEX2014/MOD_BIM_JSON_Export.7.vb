@@ -289,7 +289,7 @@ Partial Module MOD_BIM_JSON_Export
                 ' Find concrete material association info
                 Dim concreteMaterialInfo = MaterialAssociations.FirstOrDefault(Function(m) m.MaterialIndex = concreteMatIndex)
 
-                If concreteMaterialInfo.MaterialId > 0 AndAlso strutsWithThisConcrete.Count > 0 Then
+                If concreteMaterialInfo?.MaterialId > 0 AndAlso strutsWithThisConcrete.Count > 0 Then
                     ' Create concrete material association for struts
                     Dim strutIds = String.Join(",", strutsWithThisConcrete.Select(Function(s) $"#{s.StrutId}"))
                     Dim concreteName As String = If(P3.Concrete IsNot Nothing AndAlso concreteMatIndex < P3.Concrete.Length,
@@ -311,7 +311,7 @@ Partial Module MOD_BIM_JSON_Export
                 ' Find rebar material (already created by reinforcement set processing)
                 Dim rebarMaterialInfo = MaterialAssociations.FirstOrDefault(Function(m) m.MaterialIndex = rebarMatIndex)
 
-                If rebarMaterialInfo.MaterialId > 0 Then
+                If rebarMaterialInfo?.MaterialId > 0 Then
                     ' Note: Rebar material associations are handled by the reinforcement set module
                     ' We don't need to create additional associations here as they would conflict
                 End If
@@ -603,7 +603,7 @@ Partial Module MOD_BIM_JSON_Export
 
                 ' Steel indexes with no written material, meaning MaterialId 0 or less, leave
                 ' their connectors without any relationship.
-                If steelMaterialInfo.MaterialId > 0 AndAlso connectorsOfThisType.Count > 0 Then
+                If steelMaterialInfo?.MaterialId > 0 AndAlso connectorsOfThisType.Count > 0 Then
                     ' Create material association (steel to all connectors of this type)
                     Dim connectorIds = String.Join(",", connectorsOfThisType.Select(Function(c) $"#{c.ConnectorId}"))
                     Dim steelName As String = If(P3.Steel IsNot Nothing AndAlso steelMatIndex < P3.Steel.Length, P3.Steel(steelMatIndex).Name, "Steel")

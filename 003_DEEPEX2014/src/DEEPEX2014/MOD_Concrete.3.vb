@@ -51,7 +51,7 @@ Partial Module MOD_Concrete
                 MyU = MyI.UnitSystem
 
                 Uc = DetermineUnitConvertor(UnitConvert(MyU - 1), UnitConvert(0))
-                MyC.ModifyUnits(Uc)
+                MyC.ModifyUnits(Uc, False)
                 s2 = s2 * UnitConvert(MyU - 1).Dx / UnitConvert(0).Dx
                 Av2 = Av2 * UnitConvert(MyU - 1).A / UnitConvert(0).A
             End If
@@ -155,7 +155,7 @@ Partial Module MOD_Concrete
                 MyU = MyI.UnitSystem
 
                 Uc = DetermineUnitConvertor(UnitConvert(MyU - 1), UnitConvert(0))
-                MyC.ModifyUnits(Uc)
+                MyC.ModifyUnits(Uc, False)
                 s2 = s2 * UnitConvert(MyU - 1).Dx / UnitConvert(0).Dx
                 Av2 = Av2 * UnitConvert(MyU - 1).A / UnitConvert(0).A
             End If

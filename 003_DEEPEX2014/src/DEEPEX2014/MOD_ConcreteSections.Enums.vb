@@ -80,10 +80,26 @@ Partial Module MOD_ConcreteSections
         rectangle
     End Enum
 End Module
-Partial Module MOD_ConcreteSections
-    Public Enum InterfaceAdditionalFunctions
-        copyPositionedSteelBeam
-        CalculateSteelbeamPipe
-    End Enum
+' Helpers the concrete and variable steel sections share: a copy of a placed steel beam, and the
+' properties of a pipe from its diameter and wall thickness (as the pipe struts compute them).
+Module InterfaceAdditionalFunctions
+    Public Function copyPositionedSteelBeam(ByVal P As MOD_ConcreteSections.PositionedSteelBeam) As MOD_ConcreteSections.PositionedSteelBeam
+        Return New MOD_ConcreteSections.PositionedSteelBeam With {.BM = P.BM, .x = P.x, .y = P.y, .IsInternal = P.IsInternal}
+    End Function
+    Public Sub CalculateSteelbeamPipe(ByRef BM As MOD_SteelBeams.SteelBeam, ByVal D As Double, ByVal tP As Double)
+        Dim MyI As ProjectInformation = Project3D.GeneralInfo
+        BM.D = D
+        BM.tP = tP
+        BM.A = PipeA(D, tP, MyI.RoundA)
+        BM.Ixx = PipeI(D, tP, MyI.RoundIX)
+        BM.Iyy = BM.Ixx
+        BM.J = PipeJ(D, tP, MyI.RoundIX)
+        BM.Sxx = PipeSxx(D, tP, MyI.RoundSX)
+        BM.Syy = BM.Sxx
+        BM.Zxx = PipeZ(D, tP, MyI.RoundIX)
+        BM.Zyy = BM.Zxx
+        BM.rX = Math.Sqrt(BM.Ixx / BM.A)
+        BM.rY = BM.rX
+    End Sub
 End Module
 End Namespace

@@ -24,10 +24,11 @@ Partial Module MOD_DeepCalculator
         Rankine_With_Ka_M = 9
     End Enum
     Public Enum enumUndrainedAnalysis
-        None_
-        Su_Only
-        Ignore_Undrained_Soils
-        SuFi
+        None_ = 0
+        Su_Only = 1
+        ALL = 1 ' every clay undrained (the stage default)
+        Ignore_Undrained_Soils = 2
+        SuFi = 3
     End Enum
     Public Enum Soil_Type_enum
         cohesive = 1

@@ -210,9 +210,9 @@ Partial Module MOD_DeepCalculator
                     tempFS,
                     DS.ConcCodeIndex,
                     DS.Staging(Windex).Wres.RES,
-                    bRT:=DS.UseRT_Wall(Windex),
+                    UseRT_Wall:=DS.UseRT_Wall(Windex),
                     P3:=P3,
-                    AS_Wall:=DS.Staging(Windex).Wres)
+                    walLRes:=DS.Staging(Windex).Wres)
 
             Next
 

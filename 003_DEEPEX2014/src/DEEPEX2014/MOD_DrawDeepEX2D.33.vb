@@ -311,7 +311,7 @@ Partial Module MOD_DrawDeepEX2D
                     SoilHeight(n) = CSng(CurentY1 + (NLAYERS_v - SoilHeight(n)) * 0.5#)
                     SoilHeight(n) = Math.Max(SoilHeight(n), CurentY1)
 
-                    mystring = Soils(MyB.MyLayers(n).LayerIndx).Name() & SoilDSsuffix(n)
+                    mystring = Soils(MyB.MyLayers(n).LayerIndx).Name & SoilDSsuffix(n)
                     g.DrawString(mystring, MyFont, MySB, CSng(CurentX + TableWidth / 2.0# - 0.5 * g.MeasureString(mystring, MyFont).Width), SoilHeight(n))
                     SoilHeight(n) = SoilHeight(n) + SoilNameHeight
                     ' Rock with a strength model of 1 or more shows GSI, mi, d.hb and σci instead
@@ -469,7 +469,7 @@ Partial Module MOD_DrawDeepEX2D
                 SoilHeight(n) = CSng(CurentY1 + (NLAYERS_v - SoilHeight(n)) * 0.5#)
                 SoilHeight(n) = Math.Max(SoilHeight(n), CurentY1)
 
-                mystring = Soils(MyB.MyLayers(n).LayerIndx).Name()
+                mystring = Soils(MyB.MyLayers(n).LayerIndx).Name
                 g.DrawString(mystring, MyFont, MySB, CSng(CurentX + TableWidth / 2.0# - 0.5 * g.MeasureString(mystring, MyFont).Width), SoilHeight(n))
                 SoilHeight(n) = SoilHeight(n) + SoilNameHeight
 

@@ -78,7 +78,7 @@ Partial Module MOD_Footings
     Public Function Point_Load_Boussinesq_Sx_3D(ByRef Py As Double, _
                                                 ByRef xL As Double, ByRef yL As Double, ByRef zL As Double, _
                                                 ByRef xC As Double, ByRef yC As Double, ByRef zC As Double, _
-                                                ByVal v As Double, ByRef THETArad As Double) As Double
+                                                ByVal v As Double, Optional ByRef THETArad As Double = 0) As Double
         Point_Load_Boussinesq_Sx_3D = 0
 
         ' Zero distances produce infinity or NaN rather than an exception, so the Catch does not
@@ -123,7 +123,7 @@ Partial Module MOD_Footings
 
     Public Function Point_Load_Boussinesq_Sz_3D(ByRef Py As Double, _
                                                 ByRef xL As Double, ByRef yL As Double, ByRef zL As Double,
-                                                ByRef xC As Double, ByRef yC As Double, ByRef zC As Double, ByRef v As Double, ByRef THETArad As Double) As Double
+                                                ByRef xC As Double, ByRef yC As Double, ByRef zC As Double, ByRef v As Double, Optional ByRef THETArad As Double = 0) As Double
         Point_Load_Boussinesq_Sz_3D = 0
 
         Dim xLC As Double = Math.Abs(xC - xL)

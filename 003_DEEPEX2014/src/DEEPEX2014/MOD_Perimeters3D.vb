@@ -405,7 +405,7 @@ Public Module MOD_Perimeters3D
         ''' (0,0), (3,0), (3,4), (0,4) give 10 when open and 14 when closed. Coordinates are offset
         ''' first when MyOffset is not zero.
         ''' </summary>
-        Public Function ReturnLength(ByRef NN As List(Of NODE), ByRef NV As List(Of NODE_VAR), ByRef MyOffset As Double) As Double
+        Public Function ReturnLength(ByRef NN As List(Of NODE), ByRef NV As List(Of NODE_VAR), Optional ByRef MyOffset As Double = 0) As Double
             Dim i As Integer
             Dim np As Integer = PTS.Count - 1
             Dim Tot As Double

@@ -64,11 +64,11 @@ Partial Module MOD_PileSettlementAnalysis
             Dim BB As Double = P.D * DS1.ProjectInfo.ConvDX * Gam
             Dim Sve1 As Double = SVE(P3.Slabs, MyN, P.X, P.Z, xyz, FZ, MyB, True, DS1.ProjectInfo.UnitSystem, MySoils, DS1, True, UseCustomLineMode, MOD_SoilCodes.SoilCodes(0), False, P3)
             MyXL.Add_SimpleText("For compression: Examine SPT blow counts from El. " & Math.Round(P.Z, 3) & DS1.ProjectInfo.UnitL & " to El. " & Math.Round(P.Z - BB, 3) & DS1.ProjectInfo.UnitL)
-            Q1 = SPTrec.GetLowBearingPressure(StagIndex, DS1, ST, MyB, MySoils, tempUserCode, SPTbearingAssume, P.Z, P.X, 2.0#, BB, UseCustomLineMode,, PSTG, GSTG, P.MyNSPT(MyN), MyXL, SP.PileInstallMethod, unless_SVE, HA, P3)
+            Q1 = SPTrec.GetLowBearingPressure(StagIndex, DS1, ST, MyB, MySoils, tempUserCode, SPTbearingAssume, P.Z, P.X, 2.0#, BB, UseCustomLineMode, False, PSTG, GSTG, P.MyNSPT(MyN), MyXL, SP.PileInstallMethod, unless_SVE, HA, P3)
             MyXL.Add_SimpleText("For tension: Examine SPT blow counts from El. " & Math.Round(P.Z, 3) & DS1.ProjectInfo.UnitL & " to El. " & Math.Round(P.Z + BB, 3) & DS1.ProjectInfo.UnitL)
             ' The negative BB examines the zone above the plate for tension, while the positive BB
             ' looks below for compression.
-            Q1T = SPTrec.GetLowBearingPressure(StagIndex, DS1, ST, MyB, MySoils, tempUserCode, SPTbearingAssume, P.Z, P.X, 2.0#, -BB, UseCustomLineMode,, PSTG_T, GSTG_T, P.MyNSPT_TENS(MyN), MyXL, SP.PileInstallMethod, unless_SVE, HA, P3)
+            Q1T = SPTrec.GetLowBearingPressure(StagIndex, DS1, ST, MyB, MySoils, tempUserCode, SPTbearingAssume, P.Z, P.X, 2.0#, -BB, UseCustomLineMode, False, PSTG_T, GSTG_T, P.MyNSPT_TENS(MyN), MyXL, SP.PileInstallMethod, unless_SVE, HA, P3)
             ' A zero or negative effective stress zeroes both capacities, which also avoids
             ' dividing by zero. QN then stays 0.
             If Sve1 > 0.0# Then

@@ -113,11 +113,11 @@ Partial Module MOD_PileSettlementAnalysis
                 If SP.isHelical = True Then
                     ' RES.PallGEO(MyN) is handed to the plate step here and is later combined with
                     ' the structural capacity.
-                    ALFA = SetPlate_Strengths(MyN, DS.Staging(0).S(IM), HP(SP.Index), MyTB, SP, MyB, DS.Staging(0).Water, DS.ProjectInfo.UnitSystem, MySoils, GS, DS, FS_Bearing, FS_Shaft, RES.PallGEO(MyN), DS.UseCustomLineMode, , SP, HA, RES, P3)
-                    SetAllStressPoints(P3, MyN, MyB, mshPile, MySoils, GS, DS, HA.UseSoilBonds, DS.UseCustomLineMode, , StressLabel, RES.StressPoints(MyN), FS_Shaft, FS_Bearing, MyXL, SP, HA, RES, OptionLimitSVEtoTopOfPile, IsExaminingTorque)
+                    ALFA = SetPlate_Strengths(MyN, DS.Staging(0).S(IM), HP(SP.Index), MyTB, SP, MyB, DS.Staging(0).Water, DS.ProjectInfo.UnitSystem, MySoils, GS, DS, FS_Bearing, FS_Shaft, RES.PallGEO(MyN), DS.UseCustomLineMode, False, SP, HA, RES, P3)
+                    SetAllStressPoints(P3, MyN, MyB, mshPile, MySoils, GS, DS, HA.UseSoilBonds, DS.UseCustomLineMode, False, StressLabel, RES.StressPoints(MyN), FS_Shaft, FS_Bearing, MyXL, SP, HA, RES, OptionLimitSVEtoTopOfPile, IsExaminingTorque)
                 Else
-                    SetTipPlate_StrengthsNH(MyN, DS.Staging(0).S(IM), MyTB, SP, MyB, DS.Staging(0).Water, DS.ProjectInfo.UnitSystem, MySoils, GS, DS, FS_Bearing, FS_Shaft, RES.PallGEO(MyN), DS.UseCustomLineMode, , HA, RES, P3)
-                    SetAllStressPointsNH(MyN, MyB, mshPile, MySoils, GS, DS, HA.UseSoilBonds, DS.UseCustomLineMode, , StressLabel, RES.StressPoints(MyN), FS_Shaft, FS_Bearing, MyXL, SP, HA, RES, OptionLimitSVEtoTopOfPile, P3)
+                    SetTipPlate_StrengthsNH(MyN, DS.Staging(0).S(IM), MyTB, SP, MyB, DS.Staging(0).Water, DS.ProjectInfo.UnitSystem, MySoils, GS, DS, FS_Bearing, FS_Shaft, RES.PallGEO(MyN), DS.UseCustomLineMode, False, HA, RES, P3)
+                    SetAllStressPointsNH(MyN, MyB, mshPile, MySoils, GS, DS, HA.UseSoilBonds, DS.UseCustomLineMode, False, StressLabel, RES.StressPoints(MyN), FS_Shaft, FS_Bearing, MyXL, SP, HA, RES, OptionLimitSVEtoTopOfPile, P3)
                 End If
                 '=====STRUCTURAL CAPACITY CALCULATIONS===============================================================================
                 Dim MyPileSTRcode As Integer
@@ -218,12 +218,12 @@ Partial Module MOD_PileSettlementAnalysis
                 '=======================================================================
                 '=======CALCULATE SHAFT FRICTION HELICAL PILE ALONG PILE LENGTH=====================================================
                 Dim ALFA As Double
-                ALFA = SetTipPlate_StrengthsNH(MyN, DS.Staging(0).S(MyN), MyTB, SP, MyB, DS.Staging(0).Water, DS.ProjectInfo.UnitSystem, MySoils, GS, DS, FS_Bearing, FS_Shaft, RES.PallGEO(MyN), DS.UseCustomLineMode, , HA, RES, P3)
+                ALFA = SetTipPlate_StrengthsNH(MyN, DS.Staging(0).S(MyN), MyTB, SP, MyB, DS.Staging(0).Water, DS.ProjectInfo.UnitSystem, MySoils, GS, DS, FS_Bearing, FS_Shaft, RES.PallGEO(MyN), DS.UseCustomLineMode, False, HA, RES, P3)
                 ' Tension capacity at the tip of a non-helical pile is forced to zero. This must
                 ' come after SetTipPlate_StrengthsNH so that its tension values are overwritten.
                 RES.MyTipPlate.CAPGEOULT_TENS(MyN) = 0
                 RES.MyTipPlate.CAPGEO_TENS(MyN) = 0
-                SetAllStressPointsNH(MyN, MyB, mshPile, MySoils, GS, DS, HA.UseSoilBonds, DS.UseCustomLineMode, , StressLabel, RES.StressPoints(MyN), FS_Shaft, FS_Bearing, MyXL, SP, HA, RES, OptionLimitSVEtoTopOfPile, P3)
+                SetAllStressPointsNH(MyN, MyB, mshPile, MySoils, GS, DS, HA.UseSoilBonds, DS.UseCustomLineMode, False, StressLabel, RES.StressPoints(MyN), FS_Shaft, FS_Bearing, MyXL, SP, HA, RES, OptionLimitSVEtoTopOfPile, P3)
                 '=====STRUCTURAL CAPACITY CALCULATIONS===============================================================================
                 Dim TensionIsTrue As Integer = 1
                 ' A negative Fx means tension, passed on as -1; zero or positive is treated as
@@ -242,7 +242,7 @@ Partial Module MOD_PileSettlementAnalysis
                 MyPileSTRcode = DS.Staging(0).S(MyN).PileSTRcode
                 If MyPileSTRcode >= 0 Then
                     MyXL.Add_SimpleText("Allowable stress factor selected according to building code: " + PileSTRCodes(MyPileSTRcode).Decribe)
-                    RES.PallSTR(MyN) = AxialCapacityWithPileSTRcode_NH(SP, MyN, TensionIsTrue, PileSTRCodes(MyPileSTRcode), DS.ProjectInfo, MyXL, , RES, P3.Timber, P3.Concrete, P3.RebarSteel, P3.NonHelicalSections, HA)
+                    RES.PallSTR(MyN) = AxialCapacityWithPileSTRcode_NH(SP, MyN, TensionIsTrue, PileSTRCodes(MyPileSTRcode), DS.ProjectInfo, MyXL, False, RES, P3.Timber, P3.Concrete, P3.RebarSteel, P3.NonHelicalSections, HA)
                     MyXL.Add_SimpleEqual("P", "DES.CAP.STR.1", System.Math.Round(RES.PallSTR(MyN), DS.ProjectInfo.RoundF), DS.ProjectInfo.UnitF)
                 Else
                     Dim ALL_STR_FAC As Double = 1.0

@@ -168,7 +168,7 @@ Partial Module MOD_PileSettlementAnalysis
             PassBeamCheckOptions(CHK, MyN, DS, RES)
             Dim MyB As New MyXML_Result, SBC As New SteelBeamCalculator
             'principal phi, used just to determine sign...
-            SBC.Analyze_SteelBeamComb(SB, BLD, CHK, CheckMsg, MOD_SteelCodes.SteelCodes(DS.SteelCodeIndex), DS.ProjectInfo.UnitSystem,, False, MyXL, DS.ProjectInfo)
+            SBC.Analyze_SteelBeamComb(SB, BLD, CHK, CheckMsg, MOD_SteelCodes.SteelCodes(DS.SteelCodeIndex), DS.ProjectInfo.UnitSystem, 0, False, MyXL, DS.ProjectInfo)
             If MyAxlLoads.TotalLoadZcomp(MyN) > 0 Then
                 'in compression
                 If RES.StressCheckSTRcomp(MyN) < CHK.StressCheck Then
@@ -196,7 +196,7 @@ Partial Module MOD_PileSettlementAnalysis
             MyXL.Add_SimpleText("Calculate ultimate structural capacity:")
             ' This second pass reuses CHK and BLD with steel code index 2 in place of the design
             ' code, and overwrites the CHK values from the design pass.
-            SBC.Analyze_SteelBeamComb(SB, BLD, CHK, CheckMsg, MOD_SteelCodes.SteelCodes(2), DS.ProjectInfo.UnitSystem,, False, MyXL, DS.ProjectInfo)
+            SBC.Analyze_SteelBeamComb(SB, BLD, CHK, CheckMsg, MOD_SteelCodes.SteelCodes(2), DS.ProjectInfo.UnitSystem, 0, False, MyXL, DS.ProjectInfo)
             ' Math.Min means the ultimate capacity can only be lowered here, never raised above
             ' its value on entry.
             RES.PultSTR(MyN) = Math.Min(RES.PultSTR(MyN), CHK.Pa)

@@ -1097,7 +1097,7 @@ Public Module MOD_PileStrFactors
         ''' 0.5 with cap 24 and Fy 60 gives 24 / 60 = 0.4. An Fy of 0 gives 0 / 0 = NaN, and
         ''' Math.Min then returns NaN.
         ''' </summary>
-        Public Function ReturnDesignAlpha(ByRef LoadType As Integer, ByRef MyI As MODprojectInfo.ProjectInformation, ByRef Fy As Double, ByRef H As MOD_PILE_DEEPFND.Helical_Pile, ByRef MyDIAM As Double, ByRef MyPileMat As Integer, ByRef HasExtCasingB As Boolean) As Double
+        Public Function ReturnDesignAlpha(ByRef LoadType As Integer, ByRef MyI As MODprojectInfo.ProjectInformation, ByRef Fy As Double, ByRef H As MOD_PILE_DEEPFND.Helical_Pile, ByRef MyDIAM As Double, ByRef MyPileMat As Integer, Optional ByRef HasExtCasingB As Boolean = False) As Double
             ReturnDesignAlpha = 1.0
             Dim MyResistanceFactor As Double = 1
             If (PILESTR.Count > 0) Then

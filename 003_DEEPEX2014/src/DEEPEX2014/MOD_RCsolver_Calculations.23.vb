@@ -221,7 +221,7 @@ label_LR_13_5_82_C:
             COL_LV = CE.H - CE.RStop(0).C
             COL_LX = CE.Sv
 
-            COL_SA = AS_ReturnConcreteShearArea(CE, , MyXML, MyI)
+            COL_SA = AS_ReturnConcreteShearArea(CE, False, MyXML, MyI)
 
             COL_AV = AS_Return_PHI_Vc(CC.Fv, Ve, MyXML, MyI)
 

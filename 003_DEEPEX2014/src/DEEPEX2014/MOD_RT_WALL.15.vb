@@ -614,7 +614,7 @@ Partial Module MOD_RT_WALL
         AsShrinkageMin = shrkRatio * Area
 
         'Concrete partition dimensions are taken into account to find the perimeter of the concrete region
-        Perim = Mod_Math.Region_Perimeter(R.x, R.y,, R.REB_Use)
+        Perim = Mod_Math.Region_Perimeter(R.x, R.y, False, R.REB_Use)
         Perim *= ConversionFactor
 
         ' CInt rounds to the nearest whole bar, so a perimeter of 100 with NSL 12 gives 8.

@@ -191,6 +191,9 @@ Public Module MOD_Reports
         Public graph() As Graph_I
         Public printGraph() As Boolean
         Public PrintSlopeDetail As Integer
+        ' Detail codes, numbered as the table columns of Reports_Sections (7 is EQ there).
+        Public Const Lat_pressure As Integer = 0, Lat_shear As Integer = 1, Wall_surcharge As Integer = 2, Wall_presure As Integer = 3
+        Public Const Net_pressure As Integer = 4, Shear_force As Integer = 5, Deflection As Integer = 6, Moment_demands As Integer = 8, Shear_demands As Integer = 9
     End Structure
 
     Public Structure Graph_I

@@ -37,8 +37,13 @@ Partial Module MOD_SlopeStabl
     Public Enum eTypeOfBearingSupport
         LimitEquilibriumWinkler
     End Enum
-    Public Enum Mod_Precision
-        SetPrecisionMode
-    End Enum
+End Module
+' The number precision the slope searches run with (the project's setting); .NET arithmetic is
+' always in double precision, so the mode is kept for the code that reads it.
+Module Mod_Precision
+    Public PrecisionMode As Integer
+    Public Sub SetPrecisionMode(ByVal Mode As Integer)
+        PrecisionMode = Mode
+    End Sub
 End Module
 End Namespace

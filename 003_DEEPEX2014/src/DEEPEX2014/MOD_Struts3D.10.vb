@@ -341,7 +341,7 @@ Partial Module MOD_Struts3D
         ''' on StageProperties being sorted by MyN as AddNewStageProperties keeps it. Returns
         ''' Nothing when the list is empty or every entry is for a later stage.
         ''' </summary>
-        Public Function GetStageProperties(ByRef MyN As Integer, ByVal MatchExactStage As Boolean) As MOD_Supports.SupportStageProperties
+        Public Function GetStageProperties(ByRef MyN As Integer, Optional ByVal MatchExactStage As Boolean = True) As MOD_Supports.SupportStageProperties
             If StageProperties.Count = 0 Then Return Nothing
 
             If MatchExactStage Then

@@ -61,7 +61,7 @@ Public Module MOD_TrapLoadGroup
         Public Combinations As List(Of BasicLoadTrap) = New List(Of BasicLoadTrap)
         Public alongPile As Boolean = True
 
-        Sub CalculateAllLoadsAllStages(ByRef DS As DesignSection, ByRef AxLoads As List(Of LoadGroup))
+        Sub CalculateAllLoadsAllStages(ByRef DS As DesignSection, Optional ByRef AxLoads As List(Of LoadGroup) = Nothing)
             On Error Resume Next
             Dim S, T As BasicLoadTrap
             Dim icod As Integer = DS.Return_UserCodeIndex

@@ -589,7 +589,7 @@ Partial Module MOD_Wales3D
             Next
         End Sub
         Function PositionIndexStartPoint(ByRef NN As List(Of NODE), ByRef NV As List(Of NODE_VAR),
-                                         ByRef WP As List(Of WallPerimeter), ByRef WLS As List(Of WaleSegment), OptConsiderWalerExt As Boolean, ByRef Loffset As Double) As Integer
+                                         ByRef WP As List(Of WallPerimeter), ByRef WLS As List(Of WaleSegment), Optional OptConsiderWalerExt As Boolean = True, Optional ByRef Loffset As Double = 0) As Integer
             Dim Loffset0A As Double
             If OptConsiderWalerExt = False Then
                 Loffset = 0
@@ -611,7 +611,7 @@ Partial Module MOD_Wales3D
             End If
         End Function
         Function PositionIndexENDPoint(ByRef NN As List(Of NODE), ByRef NV As List(Of NODE_VAR),
-                                       ByRef WP As List(Of WallPerimeter), ByRef WLS As List(Of WaleSegment), OptConsiderWalerExt As Boolean) As Integer
+                                       ByRef WP As List(Of WallPerimeter), ByRef WLS As List(Of WaleSegment), Optional OptConsiderWalerExt As Boolean = True) As Integer
             Dim Lx1A As Double
             If OptConsiderWalerExt = False Then
                 Return MyWaler.x.GetUpperBound(0)

@@ -429,7 +429,7 @@ Partial Module MOD_Wales3D
         ''' Unlike GetStartWaler, this has no fallback to StartWalerIndex when extensions are
         ''' considered. The result is whatever ReturnIndexFromTag gives.
         ''' </summary>
-        Public Function GetStartWalerIndex(ByRef WLS As List(Of WaleSegment), OptConsiderExtensions As Boolean) As Integer
+        Public Function GetStartWalerIndex(ByRef WLS As List(Of WaleSegment), Optional OptConsiderExtensions As Boolean = True) As Integer
 
             If ExtendWalerStartType = 0 Then
                 Return Me.StartWalerIndex

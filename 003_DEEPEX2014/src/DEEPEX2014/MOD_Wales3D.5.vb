@@ -18,7 +18,7 @@ Partial Module MOD_Wales3D
                                      ByRef P3 As Project3D_Deep,
                                      ByRef THETA_RAD_START As Double,
                                      ByRef THETA_RAD_END As Double,
-                                     ByVal OptPassDrawBackToN1N2 As Boolean)
+                                     Optional ByVal OptPassDrawBackToN1N2 As Boolean = False)
 
             ' Reset first, so unconnected ends, timber wales and wale types not handled below come
             ' back as zero angles.

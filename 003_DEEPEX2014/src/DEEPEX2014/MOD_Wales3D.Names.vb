@@ -5,6 +5,7 @@ Partial Module MOD_Wales3D
         INSIDE
         CROWN
         OUTSIDE
+        Segmental = 14 ' MOD_Reports compares Wall.WallType with it: the segmental wall code
     End Enum
 End Module
 End Namespace

@@ -401,7 +401,7 @@ Namespace DEEPEX2014
 
                 'calculate flexural capacity of base wall element
                 WINPARA_SetDefaultWallMaterial(DS.GetWallSection(Windex, P3), Windex, MatS, TT, P3.Concrete, P3.Steel, DS.ShapeType, P3.Timber, P3.RebarSteel)
-                CMO = PAR_GEN_WALL_TH(DS.GetWallSection(Windex, P3), TT, MyI.UnitSystem, MyI, dummy, MaterialH, , DS.ShapeType, DS.Staging(Windex).MyWall, P3, DS.IgnoreWallHoopAction)
+                CMO = PAR_GEN_WALL_TH(DS.GetWallSection(Windex, P3), TT, MyI.UnitSystem, MyI, dummy, MaterialH, False, DS.ShapeType, DS.Staging(Windex).MyWall, P3, DS.IgnoreWallHoopAction)
 
                 ' CMO enters as a thickness: CMO 0.6 gives JJ = 0.216 / 12 = 0.018.
                 JJ = CMO ^ 3 / 12.0
@@ -411,7 +411,7 @@ Namespace DEEPEX2014
                     ' those on Windex enter the sums below.
                     If WEL(ja).IsActive(MyN) = True Then
                         WINPARA_SetDefaultWallMaterial(WSEC(WEL(ja).WallProperty(MyN)), Windex, STNMO2(ja), MWS1(ja), P3.Concrete, P3.Steel, DS.ShapeType, P3.Timber, P3.RebarSteel)
-                        MWS2(ja) = PAR_GEN_WALL_TH(WSEC(WEL(ja).WallProperty(MyN)), MWS1(ja), MyI.UnitSystem, MyI, dummy, MaterialH, , DS.ShapeType, DS.Staging(Windex).MyWall, P3, DS.IgnoreWallHoopAction)
+                        MWS2(ja) = PAR_GEN_WALL_TH(WSEC(WEL(ja).WallProperty(MyN)), MWS1(ja), MyI.UnitSystem, MyI, dummy, MaterialH, False, DS.ShapeType, DS.Staging(Windex).MyWall, P3, DS.IgnoreWallHoopAction)
                         MWS3(ja) = MWS2(ja) ^ 3 / 12.0
                     End If
                 Next

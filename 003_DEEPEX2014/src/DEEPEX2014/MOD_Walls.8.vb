@@ -601,7 +601,7 @@ Public Sub Vcapacity_PlainPileWall(ByRef MyN As Integer, ByRef MyW As Wall, ByRe
         Dim Lu1 As Double, Lu2 As Double, LuN As Double, LuM As Double
         Dim DidRedesignHappen As Boolean = False
 
-        Redesign_Wall_DetCritical(MyWres, ST, Wtop, Pi, Temp1, Wbeam, Ri, Rneeded, Critical_SlideIndex, BottomWallIndex, TopWallIndex, Stage_ID_N, Stage_ID_M)
+        Redesign_Wall_DetCritical(MyWres, ST, Wtop, Pi, Temp1, Wbeam, Ri, Rneeded, BottomWallIndex, Stage_ID_N, TopWallIndex, Stage_ID_M)
 
         Critical_SlideIndex = Critical_SlideIndex
         'now stages N and M are critical need to figure out L for each section
@@ -622,7 +622,7 @@ Public Sub Vcapacity_PlainPileWall(ByRef MyN As Integer, ByRef MyW As Wall, ByRe
             'if this wall uses a section get the lateral loads from the section or create a local section
             'the code should look like the same code we use in mod_walls-mainsub but only looking at the control stage
             'MODifies DS, finds right force and moments for cap shear and BRD
-            Call MOD_RT_WALL.OptimizeReinforcementBasedOnPoint(DS.Staging(Windex).RT_Wal, MyWsec, TopWallIndex, BottomWallIndex, Stage_ID_M, DS.Staging(Windex).MyWall.MyRT_WallIndex, MyR, P3, P3.RT_WallSections(DS.Staging(Windex).MyWall.MyRT_WallIndex))
+            Call MOD_RT_WALL.OptimizeReinforcementBasedOnPoint(MyWres, DS, DS.Staging(Windex).RT_Wal, MyWsec, BottomWallIndex, TopWallIndex, Stage_ID_N, Stage_ID_M, MyR, P3, P3.RT_WallSections(DS.Staging(Windex).MyWall.MyRT_WallIndex))
 
         Else
             Select Case MyWsec.WallType

@@ -126,7 +126,7 @@ Partial Module MODgraphs
     ''' and ScaleY are written back into MyG.
     ''' </summary>
     Sub DrawLogGraphAxesGR(ByRef g As Graphics, ByRef MyWidth As Integer, ByRef MyHeight As Integer, ByVal Xo As Double, ByVal Yo As Integer,
-                           ByRef MyG As GraphSetting, ByRef MyFontTitle As Font, ByRef MyFont As Font, ByRef secondXaxisVals As List(Of XtextVal))
+                           ByRef MyG As GraphSetting, ByRef MyFontTitle As Font, ByRef MyFont As Font, Optional ByRef secondXaxisVals As List(Of XtextVal) = Nothing)
         'first call must be on the graph box size not the picture box size
 
         'this will draw on the access with the assumption that the plotarea = picture box (only need to pass this so the access is determined right)

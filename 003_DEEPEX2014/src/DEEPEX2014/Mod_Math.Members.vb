@@ -95,7 +95,7 @@ Partial Module Mod_Math
     ''' Moves the points into the frame with origin (Xref, Yref) turned by THETAdeg, so X becomes the
     ''' station along that direction; Y (the offset across it) is written only with SetY.
     ''' </summary>
-    Sub TransformCoordinatesXref(ByRef X() As Double, ByRef Y() As Double, ByVal Xref As Double, ByVal Yref As Double, ByVal THETAdeg As Double, ByVal SetY As Boolean)
+    Sub TransformCoordinatesXref(ByRef X() As Double, ByRef Y() As Double, ByVal Xref As Double, ByVal Yref As Double, ByVal THETAdeg As Double, Optional ByVal SetY As Boolean = False)
         If X Is Nothing OrElse Y Is Nothing Then Exit Sub
         Dim c As Double = Math.Cos(RAD(THETAdeg)), sn As Double = Math.Sin(RAD(THETAdeg))
         For i As Integer = 0 To Math.Min(X.GetUpperBound(0), Y.GetUpperBound(0))

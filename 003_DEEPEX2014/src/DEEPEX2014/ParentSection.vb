@@ -56,9 +56,6 @@ Partial Module MOD_ConcreteSections
                 Return 2 * BM.D + 4 * BM.bf - 2 * BM.tw
         End Select
     End Function
-    Public Function copyPositionedSteelBeam(ByVal P As MOD_ConcreteSections.PositionedSteelBeam) As MOD_ConcreteSections.PositionedSteelBeam
-        Return New MOD_ConcreteSections.PositionedSteelBeam With {.BM = P.BM, .x = P.x, .y = P.y, .IsInternal = P.IsInternal}
-    End Function
     Public Sub WriteReinforcementLayerXML(ByRef x As System.Xml.XmlWriter, ByRef id As String, ByRef RL As MOD_ConcreteSections.ReinforcementLayer)
         LayerXml.WriteReinforcementLayerToXML(x, id, RL)
     End Sub

@@ -279,7 +279,7 @@ Public Class FRM_femOn3D
     End Sub
 
 
-    Private Sub glcontrol1_MouseDown(sender As Object, e As MouseEventArgs) Handles glcontrol1.MouseDown
+    Private Sub glcontrol1_MouseDown(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles glcontrol1.MouseDown
         If e.Button = MouseButtons.Left Then
             rotatingModel = True
             initialMousePosition.x = e.X
@@ -309,11 +309,11 @@ Public Class FRM_femOn3D
     ''' <summary>
     ''' Only panning ends here; the rotation flags are cleared in Click and MouseLeave.
     ''' </summary>
-    Private Sub glcontrol1_Mouseup(sender As Object, e As MouseEventArgs) Handles glcontrol1.MouseUp
+    Private Sub glcontrol1_Mouseup(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles glcontrol1.MouseUp
         MoveIsOn = False
     End Sub
 
-    Private Sub glcontrol1_MouseMove(sender As Object, e As MouseEventArgs) Handles glcontrol1.MouseMove
+    Private Sub glcontrol1_MouseMove(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles glcontrol1.MouseMove
         ' Checked first, so when left and right rotation are both set, the vertical rotation wins.
         If rotatingModelonY Then
 
@@ -379,7 +379,7 @@ Public Class FRM_femOn3D
 
     End Sub
 
-    Private Sub glcontrol1_MouseWheel(sender As Object, e As MouseEventArgs) Handles glcontrol1.MouseWheel
+    Private Sub glcontrol1_MouseWheel(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles glcontrol1.MouseWheel
         ' One notch forward (Delta 120) gives a factor of 0.9, and one notch back gives 1.1. A
         ' Delta of 1200 or more makes the factor zero or negative.
         zoomInandOut(target, Camera, (1 - e.Delta / 1200))

@@ -167,7 +167,7 @@ Namespace DEEPEX2014
             ''' end, boring layer bottoms and user-defined perimeter surfaces. The result can be
             ''' pushed lower and is rounded to a whole unit.
             ''' </summary>
-            Public Function ReturnProjectBottom(ByVal OptExtendBottom As Boolean) As Double
+            Public Function ReturnProjectBottom(Optional ByVal OptExtendBottom As Boolean = True) As Double
                 ' The seed is boring 1, layer 1, so Borings needs at least two entries and that
                 ' boring at least two layers, or this throws.
                 Dim MyBottom As Double = Borings(1).MyLayers(1).EL

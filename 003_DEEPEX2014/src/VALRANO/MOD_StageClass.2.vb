@@ -6,7 +6,7 @@ Partial Module MOD_StageClass
         ''' Values are written into ST2's existing envelope objects, so ST2.DR_PRESS, UPRESSL and
         ''' UPRESSR must already exist.
         ''' </summary>
-        Sub CopyStage_Surfaces(ByRef ST2 As Stage, ByRef CopyMethodsB As Boolean, ByVal OptDoNotCopyAnalysisType As Boolean)
+        Sub CopyStage_Surfaces(ByRef ST2 As Stage, ByRef CopyMethodsB As Boolean, Optional ByVal OptDoNotCopyAnalysisType As Boolean = False)
             CopyStage_Surface(ST2)
             ' Any exception here is swallowed. If an envelope or its Y array is Nothing, that
             ' envelope and the ones after it are not copied, but the method copy below still runs.

@@ -394,7 +394,7 @@ Public Class classEntitiesCollection
                 For Each tpt In topoPoints
                     ' Y is negated here because world Y points up and screen Y points down. Points
                     ' outside the visible clip are skipped.
-                    If surf.IsVisible(tpt.position.x, -tpt.position.y) Then
+                    If surf.IsVisible(CSng(tpt.position.x), -CSng(tpt.position.y)) Then
                         If tpt.is_Station Then
                             ' Name, height and code are stacked 12 / textscale above, on, and
                             ' below the point. Stations show only name and height.
