@@ -61,7 +61,7 @@ Public Class FRM_DrawConcreteSection
         MyC.Copy(MySEC)
 
         DetailSec = New ConcreteDetailedSection
-        DetailSec.SetFromConcreteSection(MySEC, , , , , 0, True _
+        DetailSec.SetFromConcreteSection(MySEC, 0, True, False, True, 0, True _
                 , 1, Project3D.Concrete, Project3D.RebarSteel, Project3D.GeneralInfo)
 
         ' SCL must be set before the modal dialog opens, because the handlers divide by it. New
@@ -86,7 +86,7 @@ Public Class FRM_DrawConcreteSection
         ' Preview bars are drawn only while a placement command is active; 0 means none.
         If Not COMM_Current < 1 Then
             ' The last size argument is never below 10. SCL 0.5 gives 10, and SCL 2 gives 20.
-            DetailSec.DrawPositionedRebars(e.Graphics, tempBars, , , , SCL, Math.Max(SCL, 1) * 10, LocalInfo)
+            DetailSec.DrawPositionedRebars(e.Graphics, tempBars, False, 0, 0, SCL, Math.Max(SCL, 1) * 10, LocalInfo, Color.Black)
         End If
 
 
@@ -293,7 +293,7 @@ Public Class FRM_DrawConcreteSection
             tempB = False
         End If
         If DetailSec Is Nothing Then DetailSec = New ConcreteDetailedSection
-        DetailSec.SetFromConcreteSection(MySEC, , tempB, , , , isBeam _
+        DetailSec.SetFromConcreteSection(MySEC, 0, tempB, False, True, 0, isBeam _
                                          , MyRCsolver.GeneralMode, Project3D.Concrete, Project3D.RebarSteel, Project3D.GeneralInfo)
         PIC_Draw1.Invalidate()
     End Sub

@@ -116,7 +116,7 @@ Partial Public Class FRM_DrawPlanNew
                 ' The existing temporary wale is drawn first. Its end nodes then give the
                 ' direction and length used for the strut suggestions.
                 ProjectPlanDraw.DrawPlan_WaleBasic(g, 0, tempWaleSeg, P3.WaleSections, P3.WallPerimeters, P3.DesignSections, P3.NODES, MyG, Project3D.GeneralInfo, MyHeight, MyWidth, MyXo, MyYo, SCLP, SCL, P3.NODES_VAR, False, False, False, P3)
-                Dim MyList As List(Of NODE) = tempWaleSeg.GetStartEndNodes(P3.NODES, P3.NODES_VAR, P3.WallPerimeters, P3.WaleSegments)
+                Dim MyList As List(Of NODE) = tempWaleSeg.GetStartEndNodes(P3.NODES, P3.NODES_VAR, P3.WallPerimeters, P3.WaleSegments, False)
                 Angle = FindAnglefromX(MyList(1), MyList(0))
                 NodeC.X = MyClickedX(0)
                 NodeC.Y = MyClickedY(0)

@@ -1,5 +1,4 @@
 Namespace DEEPEX2014
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class FRM_Reports
     Inherits System.Windows.Forms.Form
 

@@ -65,7 +65,7 @@ Public Class FRM_TopoReportInstances
     End Sub
 
     Private Sub UpdatePTSlist(ByRef o As TopoPointReportInstance, ByRef L As ListBox)
-        Dim g As TopoMonitoring = MyS.ReturnTopoMonitoringGroupFromTag(o.MonitoringGroupTag)
+        Dim g As DeepEx2.Monitoring.TopoMonitoring = MyS.ReturnTopoMonitoringGroupFromTag(o.MonitoringGroupTag)
         Dim Ind As New List(Of Integer) 'keeps measurements to be included
         L.Items.Clear()
         For Each s As String In o.PointTagList
@@ -79,14 +79,14 @@ Public Class FRM_TopoReportInstances
 
 
     Private Sub UpdateChklist(ByRef o As TopoPointReportInstance, ByRef L As CheckedListBox)
-        Dim g As TopoMonitoring = MyS.ReturnTopoMonitoringGroupFromTag(o.MonitoringGroupTag)
+        Dim g As DeepEx2.Monitoring.TopoMonitoring = MyS.ReturnTopoMonitoringGroupFromTag(o.MonitoringGroupTag)
         Dim Ind As New List(Of Integer) 'keeps measurements to be included
         L.Items.Clear()
         Dim i As Integer = -1
         ' SetItemChecked raises ItemCheck. This flag stops that handler from editing the point
         ' list while the box is refilled.
         IsUpdating = True
-        For Each s As TopoMeasurementSet In g.Measurements
+        For Each s As DeepEx2.Monitoring.TopoMeasurementSet In g.Measurements
             i += 1
             ' Unnamed measurement sets get a name written into the shared site data: the first
             ' point's name, or e.g. "N/A3" for the fourth set when it has no points.
@@ -126,7 +126,7 @@ Public Class FRM_TopoReportInstances
     Private Sub UpdateTopoGroupCBX()
         CBX_MonitoringGroup.Items.Add("Not selected")
         CBX_TopoSets.Items.Add("Not selected")
-        For Each o As TopoMonitoring In MyS.TopoMonitoringGroups
+        For Each o As DeepEx2.Monitoring.TopoMonitoring In MyS.TopoMonitoringGroups
             CBX_MonitoringGroup.Items.Add(o.Name)
             CBX_TopoSets.Items.Add(o.Name)
         Next
@@ -265,7 +265,7 @@ Public Class FRM_TopoReportInstances
         If i < 0 Then Return
         If IsUpdating Then Return
         Dim o As TopoPointReportInstance = LL(i)
-        Dim mg As TopoMonitoring = MyS.ReturnTopoMonitoringGroupFromTag(o.MonitoringGroupTag)
+        Dim mg As DeepEx2.Monitoring.TopoMonitoring = MyS.ReturnTopoMonitoringGroupFromTag(o.MonitoringGroupTag)
         ' The checklist was filled from this group in order, so the item index is also the
         ' measurement index.
         Dim j As Integer = e.Index

@@ -364,7 +364,7 @@ Partial Module MOD_3D_Project
 
 
             End Sub
-            Public Shared Sub GenerateWallItemsForWallPerimeter(ByRef WP As WallPerimeter, ByRef P3 As Project3D_Deep, ByRef WALLSEC() As Wall, SetSingleSections As Boolean)
+            Public Shared Sub GenerateWallItemsForWallPerimeter(ByRef WP As WallPerimeter, ByRef P3 As Project3D_Deep, ByRef WALLSEC() As Wall, Optional SetSingleSections As Boolean = False)
                 'THIS DETERMINES THE PROPERTIES OF WALL ITEMS topdown
 
                 For Each seg In WP.SEGS

@@ -77,9 +77,6 @@ Partial Module MOD_3D_Project
     Public Enum StructuralConnectTypes3D
         DDiaphragmWallOpening
     End Enum
-    Public Enum ListManager
-        GetListOfTags
-    End Enum
     Public Enum Excav3DType
         Perimeter
     End Enum

@@ -404,7 +404,7 @@ Partial Module MOD_3D_Wizard
                         End If
                     Else
                         ' With a negative nST, the flags are copied without any shift.
-                        Array_Copy(Of Boolean)(IsActive, WLS(I).IsActive, -1)
+                        Array_Copy(IsActive, WLS(I).IsActive, -1)
                     End If
 
                 Next
@@ -521,7 +521,7 @@ Partial Module MOD_3D_Wizard
                             ' are always kept.
                             For i = nSPxS To 2 Step -1
                                 If myOFFS(i) > L2 - Xoff Then
-                                    Array_RemoveItem(Of Double)(myOFFS, i)
+                                    Array_RemoveItem(myOFFS, i)
                                 End If
                             Next
                         End If

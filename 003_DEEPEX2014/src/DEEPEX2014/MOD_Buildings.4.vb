@@ -166,6 +166,49 @@ Partial Module MOD_Buildings
             Next
         End Sub
         ''' <summary>
+        ''' Copies stage N1 into stage N2 for the building and all its parts: floors, columns,
+        ''' beams, walls, footings and the base surcharge. Parts whose arrays are not set are skipped.
+        ''' </summary>
+        Public Sub CopyStage(ByVal N1 As Integer, ByVal N2 As Integer, ByRef DS As DesignSection, ByRef P3 As Project3D_Deep)
+            IsActive(N2) = IsActive(N1)
+            Try
+                For Each F As Floor In Floors
+                    F.CopyStage(N1, N2)
+                Next
+            Catch ex As Exception
+            End Try
+            Try
+                For Each C As BuildingColumn In Columns
+                    CopyStage_BuildingColumn(C, N1, N2)
+                Next
+            Catch ex As Exception
+            End Try
+            Try
+                For Each Bm As BuildingBeam In Beams
+                    CopyStage_BuildingBeam(Bm, N1, N2)
+                Next
+            Catch ex As Exception
+            End Try
+            Try
+                For Each Wl As BuildingWall In Walls
+                    CopyStage_BuildingWall(Wl, N1, N2)
+                Next
+            Catch ex As Exception
+            End Try
+            Try
+                For Each Ft As Footing In Foot
+                    Ft.CopyStage(N1, N2, DS, P3)
+                Next
+            Catch ex As Exception
+            End Try
+            Try
+                BaseArea.IsActive(N2) = BaseArea.IsActive(N1)
+                BaseArea.qZ(N2) = BaseArea.qZ(N1)
+                BaseArea.Z(N2) = BaseArea.Z(N1)
+            Catch ex As Exception
+            End Try
+        End Sub
+        ''' <summary>
         ''' MemberwiseClone gives a shallow copy. The new Building objects share their arrays and
         ''' section/wall objects with the originals, so changing an element through one list shows
         ''' through the other.

@@ -24,7 +24,7 @@ Partial Module MOD_ConcreteDetailSection
             ' eCapprox is the largest design strain of an extreme bar, and the sweeps run to three
             ' times it. With no bars it stays 0, and so does eRmin.
             Dim eRmin As Double = eCapprox * 3
-            Dim SNA As New sNodeCl
+            Dim NAX As New sNodeCl
             Dim myMoment As Double
             Dim MyAxial As Double
             ' Compression strain is negative: the third sweep walks down from zero and stops once
@@ -78,7 +78,7 @@ Partial Module MOD_ConcreteDetailSection
                 myMoment = 0
                 myNA_exists = False
 
-                SNA = LocateNeutralAxisGFRP(eCmax, eScn, SNmax, SeNA, RC.ec2, RC.ec3, RC.eru, ResultPos, MyAxial, myMoment, myNA_exists, CD, IsSpiral, myPHI, CS, Concrete(ConcMatIndex), RM, PHI_MAT, MyI)
+                NAX = LocateNeutralAxisGFRP(eCmax, eScn, SNmax, SeNA, RC.ec2, RC.ec3, RC.eru, ResultPos, MyAxial, myMoment, myNA_exists, CD, IsSpiral, myPHI, CS, Concrete(ConcMatIndex), RM, PHI_MAT, MyI)
                 ' This sweep keeps only negative moments, and the two mirrored sweeps below keep
                 ' only positive ones, so the arrays trace one branch and then the other.
                 If myMoment < 0 Then
@@ -94,7 +94,7 @@ Partial Module MOD_ConcreteDetailSection
 
                     If myNA_exists Then
                         NAexists(enveMax) = True
-                        sNA(enveMax) = SNA.clone
+                        sNA(enveMax) = NAX.clone
                     End If
                 End If
             Next
@@ -115,7 +115,7 @@ Partial Module MOD_ConcreteDetailSection
                 myNA_exists = False
                 myPHI = 1
 
-                SNA = LocateNeutralAxisGFRP(eScmax, eScn, SNmax, SeNA, RC.ec2, RC.ec3, RC.eru, ResultPos, MyAxial, myMoment, myNA_exists, CD, IsSpiral, myPHI, CS, Concrete(ConcMatIndex), RM, PHI_MAT, MyI)
+                NAX = LocateNeutralAxisGFRP(eScmax, eScn, SNmax, SeNA, RC.ec2, RC.ec3, RC.eru, ResultPos, MyAxial, myMoment, myNA_exists, CD, IsSpiral, myPHI, CS, Concrete(ConcMatIndex), RM, PHI_MAT, MyI)
                 If myMoment < 0 Then
                     enveMax += 1
                     ' After ten steps, a point equal to the last stored one ends the sweep.
@@ -130,7 +130,7 @@ Partial Module MOD_ConcreteDetailSection
 
                     If myNA_exists Then
                         NAexists(enveMax) = True
-                        sNA(enveMax) = SNA.clone
+                        sNA(enveMax) = NAX.clone
                     End If
 
                 Else
@@ -173,7 +173,7 @@ Exit3:
                 MyAxial = 0
                 myMoment = 0
                 myNA_exists = False
-                SNA = LocateNeutralAxisGFRP(myEcc, eScn, SNmin, SeNA, RC.ec2, RC.ec3, RC.eru, ResultPos, MyAxial, myMoment, myNA_exists, CD, IsSpiral, myPHI, CS, Concrete(ConcMatIndex), RM, PHI_MAT, MyI)
+                NAX = LocateNeutralAxisGFRP(myEcc, eScn, SNmin, SeNA, RC.ec2, RC.ec3, RC.eru, ResultPos, MyAxial, myMoment, myNA_exists, CD, IsSpiral, myPHI, CS, Concrete(ConcMatIndex), RM, PHI_MAT, MyI)
 
                 If myMoment > 0 Then
 
@@ -195,7 +195,7 @@ Exit3:
 
                     If myNA_exists Then
                         NAexists(enveMax) = True
-                        sNA(enveMax) = SNA.clone
+                        sNA(enveMax) = NAX.clone
                     End If
 
                     Menv(enveMax) = myMoment
@@ -224,14 +224,14 @@ NextStep3:
                 myMoment = 0
                 myNA_exists = False
 
-                SNA = LocateNeutralAxisGFRP(eCmax, eScn, SNmin, SeNA, RC.ec2, RC.ec3, RC.eru, ResultPos, MyAxial, myMoment, myNA_exists, CD, IsSpiral, myPHI, CS, Concrete(ConcMatIndex), RM, PHI_MAT, MyI)
+                NAX = LocateNeutralAxisGFRP(eCmax, eScn, SNmin, SeNA, RC.ec2, RC.ec3, RC.eru, ResultPos, MyAxial, myMoment, myNA_exists, CD, IsSpiral, myPHI, CS, Concrete(ConcMatIndex), RM, PHI_MAT, MyI)
                 If myMoment > 0 Then
                     enveMax += 1
                     ReDim Preserve Menv(enveMax), Nenv(enveMax), eC(enveMax), eT(enveMax), sNA(enveMax), NAexists(enveMax), PHI(enveMax)
 
                     If myNA_exists Then
                         NAexists(enveMax) = True
-                        sNA(enveMax) = SNA.clone
+                        sNA(enveMax) = NAX.clone
                     End If
 
                     Menv(enveMax) = myMoment

@@ -29,13 +29,17 @@ Partial Module MOD_DesignSectionClass
     End Enum
 End Module
 Partial Module MOD_DesignSectionClass
-    Public Enum SHAPE
-        Circular
-        Rectangular
-        Tapered
-        Circle
-        enumShape
-    End Enum
+    ' Shape codes as the drawing code names them.
+    Public Class SHAPE
+        ' The shape code of strut plates and strut transitions for a circular section.
+        Public Const Circle As Integer = MOD_HydraulicStruts.StrutShape.Circular
+        Public Enum enumShape
+            CUSTOM = -1 ' custom steel sections keep their base Type and carry IsCustom instead
+            PIPE = 1 ' SteelBeam.Type codes
+            HSS = 2
+            CIRCULAR_DEEP_EX = 2 ' DesignSection.ShapeType 2: circular excavation
+        End Enum
+    End Class
 End Module
 Partial Module MOD_DesignSectionClass
     Public Enum supportTypeName

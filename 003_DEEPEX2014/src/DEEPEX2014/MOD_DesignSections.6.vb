@@ -59,7 +59,7 @@ Partial Module MOD_DesignSections
                 End If
                 ' Timber classes are checked before the reinforcement flags, so a timber pile
                 ' never gets a concrete suffix.
-                If MyWL.WallTypeClassIndex = WallTypeClass.SoldierPileTimbersWood Or MyWL.WallTypeClassIndex = WallTypeClass.Rect_Timber_pile_by_Industrial_Timber Then
+                If MyWL.WallTypeClassIndex = WallTypeClass.TYPE_SP_TimberPile Or MyWL.WallTypeClassIndex = WallTypeClass.TYPE_SP_TimberRect Then
                     MyStr &= ": Timber piles"
                 Else
                     ' In short mode the reinforced label replaces the whole text instead of being
@@ -112,13 +112,13 @@ Partial Module MOD_DesignSections
                 End If
                 ' Both T-section classes override the plain diaphragm label with the same text.
                 ' Any wording change must be made in both blocks.
-                If MyWL.WallTypeClassIndex = WallTypeClass.Reinf_T_section_slurry_Wall_PDF_65 Then
+                If MyWL.WallTypeClassIndex = WallTypeClass.TYPE_Diaphragm_Tsection Then
                     MyStr = "T-Diaphragm wall (US: slurry wall)"
                     If UseShortVersionB Then
                         MyStr = "T-Diaphragm"
                     End If
                 End If
-                If MyWL.WallTypeClassIndex = WallTypeClass.Reinf_T_Section_Diaphragm_Wall Then
+                If MyWL.WallTypeClassIndex = WallTypeClass.TYPE_Diaphragm_TsectionInverted Then
                     MyStr = "T-Diaphragm wall (US: slurry wall)"
                     If UseShortVersionB Then
                         MyStr = "T-Diaphragm"
@@ -145,7 +145,7 @@ Partial Module MOD_DesignSections
                 End If
             Case WallType_Class.TimberSheetPile
                 MyStr = "Timber sheet pile"
-                If MyWL.WallTypeClassIndex = WallTypeClass.Steel_Plate Then
+                If MyWL.WallTypeClassIndex = WallTypeClass.TYPE_STEELPLATE Then
                     MyStr = "Steel plate"
                 End If
             Case WallType_Class.VinylSheetPiling
@@ -186,10 +186,10 @@ Partial Module MOD_DesignSections
             Case WallType_Class.SoldierPile
                 ' Timber piles take their size from W and their strength from P3.Timber, so
                 ' TimberMatIndex must be a valid index there.
-                If MyWL.WallTypeClassIndex = WallTypeClass.SoldierPileTimbersWood Then
+                If MyWL.WallTypeClassIndex = WallTypeClass.TYPE_SP_TimberPile Then
                     MyStr &= "Pile Diam: " & Math.Round(MyWL.W, 3) & " " & MyI.UnitL & ", @" & Math.Round(MyWL.S, 2) & " " & UnitLbeam & " O.C." & vbCrLf
                     MyStr &= "Fb" & SheetFyString & ".timber = " & Math.Round(P3.Timber(MyWL.TimberMatIndex).Fb, 2) & " " & UnitStress
-                ElseIf MyWL.WallTypeClassIndex = WallTypeClass.Rect_Timber_pile_by_Industrial_Timber Then
+                ElseIf MyWL.WallTypeClassIndex = WallTypeClass.TYPE_SP_TimberRect Then
                     MyStr &= "Pile Rect: " & Math.Round(MyWL.W, 3) & " " & MyI.UnitL & ", @" & Math.Round(MyWL.S, 2) & " " & UnitLbeam & " O.C." & vbCrLf
                     MyStr &= "Fb" & SheetFyString & ".timber = " & Math.Round(P3.Timber(MyWL.TimberMatIndex).Fb, 2) & " " & UnitStress
                 Else
@@ -382,7 +382,7 @@ Partial Module MOD_DesignSections
                         End If
                     End If
 
-                    If MyWL.WallTypeClassIndex = WallTypeClass.Reinf_T_section_slurry_Wall_PDF_65 Or MyWL.WallTypeClassIndex = WallTypeClass.Reinf_T_Section_Diaphragm_Wall Then
+                    If MyWL.WallTypeClassIndex = WallTypeClass.TYPE_Diaphragm_Tsection Or MyWL.WallTypeClassIndex = WallTypeClass.TYPE_Diaphragm_TsectionInverted Then
                         MyStr &= "Bf= " & Math.Round(MyWL.Diaphragm(0).Bf, 2) & " " & UnitLength & ", Tf= " & Math.Round(MyWL.Diaphragm(0).Tf, 2) & " " & UnitLength & ", Tw= " & Math.Round(MyWL.Diaphragm(0).Tw, 2) & " " & UnitLength & vbCrLf
                     End If
                     Select Case MyWL.Diaphragm(0).PrestressType
@@ -416,7 +416,7 @@ Partial Module MOD_DesignSections
                         End If
                     End If
 
-                    If MyWL.WallTypeClassIndex = WallTypeClass.Reinf_T_section_slurry_Wall_PDF_65 Or MyWL.WallTypeClassIndex = WallTypeClass.Reinf_T_Section_Diaphragm_Wall Then
+                    If MyWL.WallTypeClassIndex = WallTypeClass.TYPE_Diaphragm_Tsection Or MyWL.WallTypeClassIndex = WallTypeClass.TYPE_Diaphragm_TsectionInverted Then
                         MyStr &= "Bf= " & Math.Round(MyWL.Diaphragm(0).Bf, 2) & " " & UnitLength & ", Tf= " & Math.Round(MyWL.Diaphragm(0).Tf, 2) & " " & UnitLength & ", Tw= " & Math.Round(MyWL.Diaphragm(0).Tw, 2) & " " & UnitLength & vbCrLf
                     End If
                     Select Case MyWL.Diaphragm(0).PrestressType
@@ -468,7 +468,7 @@ Partial Module MOD_DesignSections
                 ' Unlike the other sizes here, the thickness is converted with ConvLD and rounded
                 ' to RoundDX before display.
                 MyStr &= "Thickness: " & Math.Round(MyWL.W * MyI.ConvLD, MyI.RoundDX) & " " & MyI.UnitD & vbCrLf
-                If MyWL.WallTypeClassIndex = WallTypeClass.Steel_Plate Then
+                If MyWL.WallTypeClassIndex = WallTypeClass.TYPE_STEELPLATE Then
                     MyStr &= "Fy" & SheetFyString & " = " & Math.Round(P3.Steel(MyWL.SteelMatIndex).Fb, 2) & " " & UnitStress
                 Else
                     MyStr &= "Fb" & SheetFyString & ".timber = " & Math.Round(P3.Timber(MyWL.TimberMatIndex).Fb, 2) & " " & UnitStress

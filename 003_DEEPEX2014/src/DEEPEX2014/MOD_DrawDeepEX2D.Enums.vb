@@ -42,9 +42,12 @@ Partial Module MOD_DrawDeepEX2D
     Public Enum HydroPressure_Units
         ft_lbs
     End Enum
-    Public Enum blog
-        Debug
-    End Enum
+    ' The drawing code's debug log: writes its messages to the debug trace.
+    Public NotInheritable Class blog
+        Public Shared Sub Debug(ByVal msg As String)
+            System.Diagnostics.Debug.WriteLine(msg)
+        End Sub
+    End Class
     Public Enum ST_TYP
         TIE_BACK
         TIE_BACK_UNDER_WALL

@@ -317,7 +317,7 @@ Partial Module MOD_HydraulicStruts
             Dim l1 As Double
             Dim D As Double = MainStrutSection.BM.D
             If OptIsPlan Then
-                If MainStrutSection.BM.Type = Shape.Circle Then D = MainStrutSection.BM.bf
+                If MainStrutSection.BM.Type = MOD_SteelBeams.SteelBeamType.Pipe Then D = MainStrutSection.BM.bf
             End If
             X(0) = X1 : Z(0) = Z1 + D * 0.5 * MyI.ConvDX
             X(1) = X1 : Z(1) = Z1 - D * 0.5 * MyI.ConvDX
@@ -345,7 +345,7 @@ Partial Module MOD_HydraulicStruts
             ' tP is the wall thickness for the dashed inner wall, and tF is used for circular
             ' sections.
             l1 = MainStrutSection.BM.tP
-            If MainStrutSection.BM.Type = Shape.Circle Then l1 = MainStrutSection.BM.tF
+            If MainStrutSection.BM.Type = MOD_SteelBeams.SteelBeamType.Pipe Then l1 = MainStrutSection.BM.tF
             X(0) = X1 : Z(0) = Z1 + (D * 0.5 - l1) * MyI.ConvDX
             X(1) = X1 : Z(1) = Z1 - (D * 0.5 - l1) * MyI.ConvDX
             X(2) = X1 + DIR * MyL : Z(2) = Z1 - (D * 0.5 - l1) * MyI.ConvDX

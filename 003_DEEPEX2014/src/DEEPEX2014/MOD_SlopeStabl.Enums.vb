@@ -1,17 +1,23 @@
 ' Enumerations that callers of this type name and no file held; members as the callers use them.
 Namespace DEEPEX2014
 Partial Module MOD_SlopeStabl
-    Partial Structure SlopeSearch
-        Public Enum SearchType
-            BishopMinimum
-        End Enum
-    End Structure
+    ' Values of SlopeSearch.Type: 0 to 4 are the methods the options form sets (0 Bishop), the
+    ' rest the special searches.
+    Public Enum SearchType
+        BishopMinimum = 0
+        LoadReinforcement = 5
+        MorgensternPriceNails
+        SarmaNails
+        SarmaEQ
+        MorgensternPriceForces
+        TipWedge
+    End Enum
 End Module
 Partial Module MOD_SlopeStabl
     Public Enum nSTRANDresults
         Now
         Max
-        Global
+        [Global]
     End Enum
     Public Enum eLoadFactorCode
         Ignore_load

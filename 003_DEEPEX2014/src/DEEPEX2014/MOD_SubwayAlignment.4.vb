@@ -413,6 +413,47 @@ Partial Module MOD_SubwayAlignment
 
         End Sub
 
+        ''' <summary>
+        ''' Reads the elements that WriteToXML writes; unknown or missing elements leave the field as it is.
+        ''' </summary>
+        Public Sub ReadXML(ByRef wl As XmlNodeList)
+            For Each xx As XmlNode In wl
+                Select Case xx.LocalName
+                    Case "NAME" : Me.NAME = xx.InnerText
+                    Case "STATION_DEF" : Me.STATION_DEF = xx.InnerText
+                    Case "STATION1" : Me.STATION1 = xx.InnerText
+                    Case "STATION2" : Me.STATION2 = xx.InnerText
+                    Case "TYPE" : Me.TYPE = xx.InnerText
+                    Case "TUNNEL_SECTION_TAG" : Me.TUNNEL_SECTION_TAG = xx.InnerText
+                    Case "WALL_SECTION_TAG" : Me.WALL_SECTION_TAG = xx.InnerText
+                    Case "SOE_SUPPORT_TYPE" : Me.SOE_SUPPORT_TYPE = xx.InnerText
+                    Case "ClearananceDoubleTunnels" : Me.ClearananceDoubleTunnels = xx.InnerText
+                    Case "RailLinesPerTunnel" : Me.RailLinesPerTunnel = xx.InnerText
+                    Case "TwoDirectional" : Me.TwoDirectional = xx.InnerText
+                End Select
+            Next
+        End Sub
+
+        ''' <summary>
+        ''' The index in L of the construction section that applies at Station and whose TYPE is one of
+        ''' TypesToMatch, or -1. A section limited to STATION1..STATION2 is preferred to one defined for
+        ''' the whole alignment; among equals the first in the list wins.
+        ''' </summary>
+        Public Shared Function ReturnApplicableIndexAtStation(ByVal Station As Double, ByRef L As List(Of SubwayConstructionSection), ByRef TypesToMatch As List(Of Integer)) As Integer
+            Dim iWhole As Integer = -1
+            If L Is Nothing Then Return -1
+            For i As Integer = 0 To L.Count - 1
+                Dim cs As SubwayConstructionSection = L(i)
+                If TypesToMatch IsNot Nothing AndAlso Not TypesToMatch.Contains(cs.TYPE) Then Continue For
+                If cs.STATION_DEF = STATION_DEF_SPECIFIED_PTS Then
+                    If Station >= Math.Min(cs.STATION1, cs.STATION2) AndAlso Station <= Math.Max(cs.STATION1, cs.STATION2) Then Return i
+                ElseIf iWhole < 0 Then
+                    iWhole = i
+                End If
+            Next
+            Return iWhole
+        End Function
+
     End Class
 
 End Module

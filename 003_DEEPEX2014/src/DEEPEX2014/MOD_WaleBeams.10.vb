@@ -187,7 +187,7 @@ Partial Module MOD_WaleBeams
             If DS.GetWallSection(MySP.WallIndex, p3).UsePileOffset Then
                 ' And binds tighter than Or, so inside the outer check this holds for sheet pile
                 ' walls and for steel deep-mix walls.
-                If DS.GetWallSection(MySP.WallIndex, p3).UsePileOffset And DS.Staging(MySP.WallIndex).MyWall.WallType = Walls.SheetPileWall Or DS.Staging(MySP.WallIndex).MyWall.WallType = Walls.SteelDeepMixWall Then
+                If DS.GetWallSection(MySP.WallIndex, p3).UsePileOffset And DS.Staging(MySP.WallIndex).MyWall.WallType = MOD_Walls.WallType.SINGLESHEETWALL Or DS.Staging(MySP.WallIndex).MyWall.WallType = MOD_Walls.WallType.SOLDIERPILE Then
                     Wall1_W += DS.GetWallSection(MySP.WallIndex, p3).PileOffset
                 End If
             End If

@@ -170,7 +170,7 @@ Partial Module Reports
 
                         rv.UseAutoScale = True
                         rv.ReverseY = True
-                        MODgraphs.SetDrawingScales(g:=rv, h:=h, w:=wImg, dx:=W, dy:=Wh)
+                        MODgraphs.SetDrawingScales(rv, wImg, h, W, Wh)
 
                         ' One common scale keeps the wall undistorted. Taking the smaller one
                         ' makes both directions fit.

@@ -320,6 +320,49 @@ Partial Module Reports
             End Try
         End Function
         ''' <summary>
+        ''' One building: its name, plan and height, then the details that the flags ask for (the
+        ''' general basement, exterior and interior walls, the floors, columns, footings and walls).
+        ''' </summary>
+        Private Shared Function building(ByRef B As MOD_Buildings.Building, ByVal index As Integer, ByVal showGeneralWalls As Boolean, ByVal showFloors As Boolean,
+                                         ByVal showColumns As Boolean, ByVal showFootings As Boolean, ByVal showWalls As Boolean) As XtraReport
+            Try
+                Dim repo As New XtraReportBuilder
+                Dim UL As String = " " & Project3D.GeneralInfo.UnitL
+                repo.addLine(0, "Building " & index & ": " & B.Name, TABLE_TITLE_FONT)
+                repo.addLine(16, "X0 = " & Math.Round(B.X0, 3) & UL & ", Y0 = " & Math.Round(B.Y0, 3) & UL & ", Bx = " & Math.Round(B.Xwidth, 3) & UL & ", By = " & Math.Round(B.Ywidth, 3) & UL &
+                             ", Floors = " & B.nFloors & ", Basements = " & B.nBasement & ", H = " & Math.Round(B.H, 3) & UL & ", Hb = " & Math.Round(B.Hb, 3) & UL & ", Grade EL = " & Math.Round(B.GradeEL, 3) & UL, SECTION_TEXT_FONT)
+                repo.addSpace(4)
+                If showGeneralWalls Then
+                    If B.HasBasementWalls Then repo.addSubreport(16, buildingWall(B.BasementWall, "Basement walls"))
+                    If B.HasExteriorWalls Then repo.addSubreport(16, buildingWall(B.ExteriorWall, "Exterior walls"))
+                    If B.HasInteriorWalls Then repo.addSubreport(16, buildingWall(B.InteriorWall, "Interior walls"))
+                End If
+                If showFloors AndAlso B.Floors IsNot Nothing Then
+                    For i = 0 To B.Floors.GetUpperBound(0) : For j = 0 To B.Floors.GetUpperBound(1) : For k = 0 To B.Floors.GetUpperBound(2)
+                                If B.Floors(i, j, k) IsNot Nothing Then repo.addSubreport(16, buildingFloor(B.Floors(i, j, k), "Floor (" & i & ", " & j & ", " & k & ")"))
+                            Next : Next : Next
+                End If
+                If showColumns AndAlso B.Columns IsNot Nothing Then
+                    For i = 0 To B.Columns.GetUpperBound(0) : For j = 0 To B.Columns.GetUpperBound(1) : For k = 0 To B.Columns.GetUpperBound(2)
+                                If B.Columns(i, j, k) IsNot Nothing Then repo.addSubreport(16, buildingColumn(B.Columns(i, j, k), "Column (" & i & ", " & j & ", " & k & ")"))
+                            Next : Next : Next
+                End If
+                If showFootings AndAlso B.Foot IsNot Nothing Then
+                    For i = 0 To B.Foot.GetUpperBound(0) : For j = 0 To B.Foot.GetUpperBound(1)
+                            If B.Foot(i, j) IsNot Nothing Then repo.addSubreport(16, buildingFooting(B.Foot(i, j), "Footing (" & i & ", " & j & ")"))
+                        Next : Next
+                End If
+                If showWalls AndAlso B.Walls IsNot Nothing Then
+                    For i = 0 To B.Walls.GetUpperBound(0)
+                        If B.Walls(i) IsNot Nothing Then repo.addSubreport(16, buildingWall(B.Walls(i), "Wall " & i))
+                    Next
+                End If
+                Return repo.getReport
+            Catch ex As Exception
+                Return Nothing
+            End Try
+        End Function
+        ''' <summary>
         ''' Writes the buildings section title and text, then one subreport per building. Any error
         ''' drops the whole section by returning Nothing.
         ''' </summary>

@@ -114,7 +114,7 @@ Namespace DEEPEX2014
                         ' the drawing call.
                         Dim scale As Double = ScaleX * Project3D.GeneralInfo.ConvDX
                         ' Draws against the first design section in the project.
-                        WB.DrawBase(G, Graph, scale, ScaleX, , , MyW, Project3D.DesignSections(0))
+                        WB.DrawBase(G, Graph, scale, ScaleX, 0, 0, MyW, Project3D.DesignSections(0), 0, False, False, False)
                         XRB.addImage(0, Image)
                     Catch ex As Exception
 

@@ -385,7 +385,7 @@ Partial Module Reports
 
                     ' BD is filled from C here. The rebar table further down reads BD.MyRB, so
                     ' this call must stay ahead of it.
-                    .SetFromConcreteSection(C, 0, True, False, True, 0, C.IsBeam,,
+                    .SetFromConcreteSection(C, 0, True, False, True, 0, C.IsBeam, 1,
                      Project3D.Concrete, Project3D.RebarSteel, Project3D.GeneralInfo)
 
                     ' The drawing area is 650 wide by 350 high. SetDrawScale takes Height before

@@ -239,7 +239,7 @@ Partial Module Reports
 
                     ' The header band starts at height 0. Its content fits because the labels
                     ' below are placed by Top and allowed to grow.
-                    With builder.getBand(Of ReportHeaderBand)()
+                    With builder.getBand()
                         .Height = 0
                         ' These are set before the first getBlock call, so every block read
                         ' afterward uses this design section.

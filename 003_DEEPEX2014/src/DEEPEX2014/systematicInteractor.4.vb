@@ -275,7 +275,7 @@ Partial Class systematicInteractor
 
                             ' The stiffness is scaled by spacing S and used for both the free and
                             ' the bonded parts, with a ratio of 1.
-                            k = DeepCalculator.MSE_Stiffness(sup, P3) * sup.S
+                            k = DeepCalculator.MSE_Stiffness(sup, P3, Nothing, 0) * sup.S
                             Dim kr As Double = 1
 
 

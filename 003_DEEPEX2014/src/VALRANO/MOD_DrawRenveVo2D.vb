@@ -1,9 +1,9 @@
 Imports System.Drawing.Drawing2D
 
 Namespace DEEPEX2014
-Partial Module MOD_DrawRenveVo2D
+Partial Module MOD_DrawDeepEX2D
 
-    Partial Public Class DrawRenveVo2D
+    Partial Public Class DrawDeepEX2D
 
 
 

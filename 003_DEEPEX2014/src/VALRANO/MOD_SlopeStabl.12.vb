@@ -312,7 +312,7 @@ Partial Module MOD_SlopeStabl
                         ' The Hoek-Brown conversion runs only when RockStrengthModel is 1 or more.
                         ' Otherwise the soil's own FR and c stay.
                         If Not HB_StrengthModel1 < 1 Then 'does not apply hoek brown criteria
-                            If SLS.Type = SlopeSearch.SearchType.BishopMinimum Then
+                            If SLS.Type = SearchType.BishopMinimum Then
                                 HoekBrownConverter.SetMohrCoulombForSlopeBishop(FR1, c1, a_hb1, m_hb1, s_hb1, Qu1, sveL, mi1)
                             Else
                                 ' Sigma3 is the vertical effective stress times cos of the base
@@ -399,7 +399,7 @@ Partial Module MOD_SlopeStabl
                 If SoilType2 = 5 Then 'Rock?
                     If Not HB_StrengthModel2 < 1 Then 'does not apply hoek brown criteria
                         Dim S3 = sveR * Math.Cos(System.Math.Abs(anDIR))
-                        If SLS.Type = SlopeSearch.SearchType.BishopMinimum Then
+                        If SLS.Type = SearchType.BishopMinimum Then
                             HoekBrownConverter.SetMohrCoulombForSlopeBishop(FR2, c2, a_hb2, m_hb2, s_hb2, Qu2, sveR, mi2)
                         Else
                             Select Case MyHoekBrownMethod

@@ -1,7 +1,0 @@
-' Enumerations that callers of this type name and no file held; members as the callers use them.
-Namespace DEEPEX2014
-Public Enum sg_helper
-    getClosestDXFcolorByRGB
-    getDXFcolor
-End Enum
-End Namespace
