@@ -22,8 +22,8 @@ Public Class BuildingEdit
     ''' </summary>
     Public Sub loadColums()
         CBX_columns.Items.Clear()
-        For i As Integer = 0 To systematic3d.buildings(0).columns.Count - 1
-            CBX_columns.Items.Add(systematic3d.buildings(0).columns(i).tag)
+        For i As Integer = 0 To Project3D.systematic3d.buildings(0).columns.Count - 1
+            CBX_columns.Items.Add(Project3D.systematic3d.buildings(0).columns(i).tag)
         Next
     End Sub
 
@@ -31,10 +31,10 @@ Public Class BuildingEdit
         If (CBX_columns.SelectedIndex > -1) Then
             ' The colour is set before updateGraphics_Pre is called so the rebuilt section picks
             ' it up; each beam reached by Beam2Tag is then turned yellow the same way.
-            systematic3d.buildings(0).columns(CBX_columns.SelectedIndex).GraphicsSection.colorS = Color.Red
-            systematic3d.buildings(0).columns(CBX_columns.SelectedIndex).updateGraphics_Pre()
-            For i As Integer = 0 To systematic3d.buildings(0).columns(CBX_columns.SelectedIndex).beamToBeamConnections.Count - 1
-                Dim beam2 = systematic3d.getComponent(systematic3d.buildings(0).columns(CBX_columns.SelectedIndex).beamToBeamConnections(i).Beam2Tag)
+            Project3D.systematic3d.buildings(0).columns(CBX_columns.SelectedIndex).GraphicsSection.colorS = Color.Red
+            Project3D.systematic3d.buildings(0).columns(CBX_columns.SelectedIndex).updateGraphics_Pre()
+            For i As Integer = 0 To Project3D.systematic3d.buildings(0).columns(CBX_columns.SelectedIndex).beamToBeamConnections.Count - 1
+                Dim beam2 = Project3D.systematic3d.getComponent(Project3D.systematic3d.buildings(0).columns(CBX_columns.SelectedIndex).beamToBeamConnections(i).Beam2Tag)
                 beam2.GraphicsSection.colorS = Color.Yellow
                 beam2.updateGraphics_Pre()
             Next

@@ -38,7 +38,7 @@ Partial Public Class DeepMainElegant
             ' above.
             MyWll = Math.Max(MyWll, 0)
             ' Indices of the checked walls. The update is limited to these.
-            MyUnd = ListOfCheckedItemsFromCheckListBox(CHK_UseWall)
+            MyUnd = DeepCommandCenters.ListOfCheckedItemsFromCheckListBox(CHK_UseWall)
 
             ' The backup must come before the update so that undo restores the state from before
             ' the change. It covers the parent and the sections linked to it.
@@ -87,7 +87,7 @@ Partial Public Class DeepMainElegant
             MyChk = GetMyDSParent(Project3D.DesignSections, MyChk)
             MyWll = CHK_UseWall.SelectedIndex
             MyWll = Math.Max(MyWll, 0)
-            MyUnd = ListOfCheckedItemsFromCheckListBox(CHK_UseWall)
+            MyUnd = DeepCommandCenters.ListOfCheckedItemsFromCheckListBox(CHK_UseWall)
 
             MyBackUp.BackUpProject(Project3D, 1, DesignSection.ListOfLinkedDS(Project3D.DesignSections, MyChk))
             DeepCommandCenters.ApplyUpdateCommandWithAsk(Project3D, MyChk, MySG, MyContext, True, 0, True, MyUnd, 0, 0, MyUndoTextSS, MyUndoTextAction, True, False)
@@ -126,7 +126,7 @@ Partial Public Class DeepMainElegant
             MyChk = GetMyDSParent(Project3D.DesignSections, MyChk)
             MyWll = CHK_UseWall.SelectedIndex
             MyWll = Math.Max(MyWll, 0)
-            MyUnd = ListOfCheckedItemsFromCheckListBox(CHK_UseWall)
+            MyUnd = DeepCommandCenters.ListOfCheckedItemsFromCheckListBox(CHK_UseWall)
 
 
             ' MyVALB takes the place of the fixed True used by the mode commands. The caller's
@@ -163,7 +163,7 @@ Partial Public Class DeepMainElegant
             MyWll = CHK_UseWall.SelectedIndex
             MyWll = Math.Max(MyWll, 0)
 
-            MyUnd = ListOfCheckedItemsFromCheckListBox(CHK_UseWall)
+            MyUnd = DeepCommandCenters.ListOfCheckedItemsFromCheckListBox(CHK_UseWall)
             MyBackUp.BackUpProject(Project3D, 1, DesignSection.ListOfLinkedDS(Project3D.DesignSections, MyChk))
             DeepCommandCenters.ApplyUpdateCommandWithAsk(Project3D, MyChk, MySG, MyContext, True, 0, True, MyUnd, 0, 0, MyUndoTextSS, MyUndoTextAction, True, False)
             'change icons:

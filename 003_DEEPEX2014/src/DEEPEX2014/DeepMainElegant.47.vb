@@ -127,7 +127,7 @@ Partial Public Class DeepMainElegant
             ' Command 32 belongs to this toggle. Ka shares 33 and Kp shares 34 with their
             ' second-wall versions.
             Dim idstage = 32
-            Update_Calc_CommandNewDS(Project3D.DesignSections(nparend), nst, idstage, bb, 0, dd, False, 0, 0)
+            DeepCommandCenters.Update_Calc_CommandNewDS(Project3D.DesignSections(nparend), nst, idstage, bb, 0, dd, False, 0, 0)
         Catch ex As Exception
 
         End Try
@@ -155,7 +155,7 @@ Partial Public Class DeepMainElegant
             If ires = vbYes Then dd = True Else dd = False
             Dim nst As Integer = Project3D.DesignSections(nDesignSection).StageCur
             Dim idstage = 33
-            Update_Calc_CommandNewDS(Project3D.DesignSections(nparend), nst, idstage, bb, 0, dd, False, 0, 0)
+            DeepCommandCenters.Update_Calc_CommandNewDS(Project3D.DesignSections(nparend), nst, idstage, bb, 0, dd, False, 0, 0)
         Catch ex As Exception
 
         End Try
@@ -182,7 +182,7 @@ Partial Public Class DeepMainElegant
             If ires = vbYes Then dd = True Else dd = False
             Dim nst As Integer = Project3D.DesignSections(nDesignSection).StageCur
             Dim idstage = 34
-            Update_Calc_CommandNewDS(Project3D.DesignSections(nparend), nst, idstage, bb, 0, dd, False, 0, 0)
+            DeepCommandCenters.Update_Calc_CommandNewDS(Project3D.DesignSections(nparend), nst, idstage, bb, 0, dd, False, 0, 0)
         Catch ex As Exception
 
         End Try
@@ -209,7 +209,7 @@ Partial Public Class DeepMainElegant
             WallList = GenerateWallListForSecondWall()
             Dim idstage = 33
             ' The same id 33 as TOG_KaC1. Only the wall list tells the two apart.
-            Update_Calc_CommandNewDS(Project3D.DesignSections(nparend), nst, idstage, bb, 0, dd, False, WallList, 0)
+            DeepCommandCenters.Update_Calc_CommandNewDS(Project3D.DesignSections(nparend), nst, idstage, bb, 0, dd, False, WallList, 0)
         Catch ex As Exception
 
         End Try
@@ -223,7 +223,7 @@ Partial Public Class DeepMainElegant
     ''' becomes {1}; nothing checked becomes {1}.
     ''' </summary>
     Private Function GenerateWallListForSecondWall() As List(Of Integer)
-        GenerateWallListForSecondWall = ListOfCheckedItemsFromCheckListBox(CHK_UseWall)
+        GenerateWallListForSecondWall = DeepCommandCenters.ListOfCheckedItemsFromCheckListBox(CHK_UseWall)
         If GenerateWallListForSecondWall.Count = 0 Then
             GenerateWallListForSecondWall = New List(Of Integer)
             GenerateWallListForSecondWall.Add(1)
@@ -259,7 +259,7 @@ Partial Public Class DeepMainElegant
             WallList = GenerateWallListForSecondWall()
             Dim idstage = 34
             ' The same id 34 as TOG_KpC1. Only the wall list tells the two apart.
-            Update_Calc_CommandNewDS(Project3D.DesignSections(nparend), nst, idstage, bb, 0, dd, False, WallList, 0)
+            DeepCommandCenters.Update_Calc_CommandNewDS(Project3D.DesignSections(nparend), nst, idstage, bb, 0, dd, False, WallList, 0)
         Catch ex As Exception
 
         End Try

@@ -224,7 +224,7 @@ Partial Public Class DeepMainElegant
     End Sub
 
     Private Sub TOG_DrawCustomLayerLine_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TOG_DrawCustomLayerLine.Click
-        PushButton("PushDrawCustomLayer", TOG_DrawCustomLayerLine.Pressed)
+        DeepCommandManager.PushButton("PushDrawCustomLayer", TOG_DrawCustomLayerLine.Pressed)
     End Sub
     Private Sub BTN_CustomLayers_ButtonClick(sender As Object, e As EventArgs) Handles BTN_CustomLayers.ButtonClick
         Dim bOK As Boolean
@@ -258,7 +258,7 @@ Partial Public Class DeepMainElegant
     End Sub
 
     Private Sub btnAddUniformAreaLoad2_Click(sender As Object, e As EventArgs) Handles btnAdd3Dsurcharge.Click
-        PushButton("PushAddUniformAreaLoad", btnAdd3Dsurcharge.Pressed)
+        DeepCommandManager.PushButton("PushAddUniformAreaLoad", btnAdd3Dsurcharge.Pressed)
 
         If btnAdd3Dsurcharge.Pressed = True Then
             ' Tabs are matched case-insensitively on "project plan", the same text given to the

@@ -344,7 +344,7 @@ Namespace DEEPEX2014
         ''' <returns>The id of the uploaded file.</returns>
         Private Async Function UploadPdfAsyncToBoringAssistant(filePath As String) As Task(Of String)
             Using httpClient As New Net.Http.HttpClient()
-                httpClient.DefaultRequestHeaders.Authorization = New Net.Http.Headers.AuthenticationHeaderValue("Bearer", GetAgent())
+                httpClient.DefaultRequestHeaders.Authorization = New Net.Http.Headers.AuthenticationHeaderValue("Bearer", MOD_AI_Chat_Client.GetAgent())
 
                 Using form As New Net.Http.MultipartFormDataContent()
                     Dim fileBytes As Object = System.IO.File.ReadAllBytes(filePath)

@@ -228,7 +228,7 @@ Partial Public Class DeepMainElegant
                 fs.Close()
                 ' The file was just created empty, so opening it for append writes from the start.
                 Dim my_file As StreamWriter = My.Computer.FileSystem.OpenTextFileWriter(PythonConfigFile, True)
-                my_file.WriteLine(PythonVersion)
+                my_file.WriteLine(MOD_Python.PythonVersion)
                 my_file.WriteLine("")
                 my_file.WriteLine("Installed Modules: ")
                 my_file.WriteLine("Pip")
@@ -246,7 +246,7 @@ Partial Public Class DeepMainElegant
             For Each line As String In AllLines
 
                 If line.Contains("Version") = True Then
-                    If line <> PythonVersion Then
+                    If line <> MOD_Python.PythonVersion Then
                         DirAreadyExists = True
                     End If
                 End If

@@ -44,6 +44,7 @@ Partial Class DeepMainElegant
     Friend WithEvents TOG_KaC2 As Elegant.Ui.ToggleButton
     Friend WithEvents TOG_KpC2 As Elegant.Ui.ToggleButton
     Friend WithEvents BTN_OpenDocsWeb As Elegant.Ui.Button
+    Friend WithEvents BTN_VisitGeologismiki As Elegant.Ui.Button
     Friend WithEvents RibbonGroup15 As Elegant.Ui.RibbonGroup
     Friend WithEvents BTN_OpenExamplesClassic As Elegant.Ui.Button
     Friend WithEvents BTN_OpenExamplesNL As Elegant.Ui.Button

@@ -344,8 +344,8 @@ Partial Public Class DeepMainElegant
             SetStandardWarnings(StandardWarnings, P3.GeneralInfo.UnitSystem, UnitConvert, Math.Max(LangNumber, 0))
         Catch ex As Exception
         End Try
-        InitializeMissingItems(P3.Linings)
-        InitializeMissingItems(P3.TimeHistoryMultipliers)
+        XML_DeepEX_Save.InitializeMissingItems(P3.Linings)
+        XML_DeepEX_Save.InitializeMissingItems(P3.TimeHistoryMultipliers)
 
         ' With SKIP_NEWmdiChild set, the model is still reset but no tab, list, tree or
         ' load-combination display is refreshed.

@@ -487,6 +487,7 @@ Partial Class DeepMainElegant
         Me.TOG_KaC2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_KaC2", .Text = "KaC2"}
         Me.TOG_KpC2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_KpC2", .Text = "KpC2"}
         Me.BTN_OpenDocsWeb = New Elegant.Ui.Button() With {.Name = "BTN_OpenDocsWeb", .Text = "OpenDocsWeb"}
+        Me.BTN_VisitGeologismiki = New Elegant.Ui.Button() With {.Name = "BTN_VisitGeologismiki", .Text = "VisitGeologismiki"}
         Me.RibbonGroup15 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup15", .Text = "RibbonGroup15"}
         Me.BTN_OpenExamplesClassic = New Elegant.Ui.Button() With {.Name = "BTN_OpenExamplesClassic", .Text = "OpenExamplesClassic"}
         Me.BTN_OpenExamplesNL = New Elegant.Ui.Button() With {.Name = "BTN_OpenExamplesNL", .Text = "OpenExamplesNL"}
@@ -2203,7 +2204,7 @@ Partial Class DeepMainElegant
         Me.RGROUP_PARATIE_FS.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_UseParatieConventionalFS, Me.BTN_recentFiles})
         Me.RecentFilesPopup.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_OpenHelpManual})
         Me.RibbonGroup14.Controls.AddRange(New System.Windows.Forms.Control() {Me.Button2, Me.Button3})
-        Me.GROUP_Cracking.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_UseLongTerm, Me.TXT_CrackLongTerm, Me.TXT_CrackShortTerm, Me.Separator35, Me.TOG_OptimizeWedge, Me.Separator36, Me.TOG_KaC1, Me.TOG_KpC1, Me.Separator37, Me.TOG_KaC2, Me.TOG_KpC2, Me.BTN_OpenDocsWeb})
+        Me.GROUP_Cracking.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_UseLongTerm, Me.TXT_CrackLongTerm, Me.TXT_CrackShortTerm, Me.Separator35, Me.TOG_OptimizeWedge, Me.Separator36, Me.TOG_KaC1, Me.TOG_KpC1, Me.Separator37, Me.TOG_KaC2, Me.TOG_KpC2, Me.BTN_OpenDocsWeb, Me.BTN_VisitGeologismiki})
         Me.RibbonGroup15.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_OpenExamplesClassic, Me.BTN_OpenExamplesNL, Me.ButtonGroup11, Me.CHK_IgnoreComments, Me.LAB_CommentsParatie, Me.BTN_OpenTheoryMan})
         Me.RibbonTabPageOptimize.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup17, Me.RibbonGroup18, Me.Group_GEO_OPT, Me.RibbonGroup19})
         Me.RibbonGroup17.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_DES_Support})

@@ -136,14 +136,14 @@ Partial Public Class DeepMainElegant
         ' The call is late-bound: sender must expose Text. The template buttons built in the popup
         ' supply the file name this way.
         Dim A As String = sender.Text
-        launchFromFile(A, True)
+        ReportTemplate.launchFromFile(A, True)
         sender.Text = A
     End Sub
     Private Sub SPLT_Reports_IsPopupOpenChanging(sender As Object, e As Elegant.Ui.IsPopupOpenChangingEventArgs) Handles SPLT_Reports.IsPopupOpenChanging
         Try
             ' The popup is rebuilt each time it opens, so it lists the templates found at that
             ' moment. A Nothing list leaves the popup empty.
-            Dim tempList() As String = getTemplateList()
+            Dim tempList() As String = ReportTemplate.getTemplateList()
             SPLT_Reports.Popup.Items.Clear()
             If (Not (tempList Is Nothing)) Then
                 For J As Integer = 0 To tempList.Length - 1

@@ -639,7 +639,7 @@ Public Class FRM_3DFEM
 
 
         Project3D.StageNumber = myStage
-        CreateAnimatedGifImageMagick(imageFiles, outputFile, DrawDeepEX2D.GIF_Image_Delay, 5)
+        DrawDeepEX2D.CreateAnimatedGifImageMagick(imageFiles, outputFile, DrawDeepEX2D.GIF_Image_Delay, 5)
         TBC_Stages.SelectedIndex = myStage
         ' Needed when myStage is the last stage: the selection does not change then, and the
         ' graphics still hold the soil-hidden frame.

@@ -755,7 +755,7 @@ Partial Public Class FRM_SegmentalLining
         cp.THETA_REF = 0
         cp.SectionIndex = LST.SelectedIndex
         cp.SectionTag = o.TAG
-        DrawSegmentalLiningPositions(g, MyG, 0, 0, Project3D.GeneralInfo, cp, 0, val, Brushes.LightGray, 0, 0, val.JOINTS, val.PANELS, False)
+        DrawDeepEX2D.DrawSegmentalLiningPositions(g, MyG, 0, 0, Project3D.GeneralInfo, cp, 0, val, Brushes.LightGray, 0, 0, val.JOINTS, val.PANELS, False)
 
         PBX.Image = bmpGEN
         PBX.Refresh()
@@ -796,7 +796,7 @@ Partial Public Class FRM_SegmentalLining
         Center.Y = 0
         Center.Z = 0
 
-        DrawSegmentalPanelTopView(g, Mytop, Center,
+        DrawDeepEX2D.DrawSegmentalPanelTopView(g, Mytop, Center,
                                   Project3D.GeneralInfo, np, val,
                                   Brushes.LightGray, 0, 0, 0, Math.PI / 2)
 

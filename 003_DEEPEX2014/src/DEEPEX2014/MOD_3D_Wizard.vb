@@ -372,7 +372,7 @@ Partial Public Module MOD_3D_Wizard
                                 SectIndex = UserStrutIndx
                             End If
                             If Not UseSplaysForRect Then
-                                Gen3D_RectShapeWalesAndStruts(NN, NV, WP(iWP), WLS, iz, 0, P3.Struts3D, MyN0, j + MyN0, DS.Supports(wallsupports(l)).Z, wallsupports(l), iWP, DS.Supports(wallsupports(l)).S * PERoffset, DS.Supports(wallsupports(l)).S, DS.Supports(wallsupports(l)).IsActive, mystring, kH, SectIndex, StrutSect, UseHYDwale, iHYDwale, ForceCustomStrutLocations, dxUser, dyUser, P3, Force45Deg)
+                                WizardRenveVo3D.Gen3D_RectShapeWalesAndStruts(NN, NV, WP(iWP), WLS, iz, 0, P3.Struts3D, MyN0, j + MyN0, DS.Supports(wallsupports(l)).Z, wallsupports(l), iWP, DS.Supports(wallsupports(l)).S * PERoffset, DS.Supports(wallsupports(l)).S, DS.Supports(wallsupports(l)).IsActive, mystring, kH, SectIndex, StrutSect, UseHYDwale, iHYDwale, ForceCustomStrutLocations, dxUser, dyUser, P3, Force45Deg)
 
                             Else
                                 ' The splay variant also takes the splay offset, section and main
@@ -395,7 +395,7 @@ Partial Public Module MOD_3D_Wizard
                                     SectIndex = UserStrutIndx
                                 End If
 
-                                Gen3D_RectShapeWalesAndStruts(NN, NV, WP(iWP), WLS, iz, 0, P3.Struts3D, MyN0, j + MyN0, DS.Supports(wallsupports(l)).Z, wallsupports(l), iWP, DS.Supports(wallsupports(l)).S * PERoffset, DS.Supports(wallsupports(l)).S, DS.Supports(wallsupports(l)).IsActive, mystring, kH, SectIndex, StrutSect, UseHYDwale, iHYDwale, ForceCustomStrutLocations, dxUser, dyUser, P3, Force45Deg)
+                                WizardRenveVo3D.Gen3D_RectShapeWalesAndStruts(NN, NV, WP(iWP), WLS, iz, 0, P3.Struts3D, MyN0, j + MyN0, DS.Supports(wallsupports(l)).Z, wallsupports(l), iWP, DS.Supports(wallsupports(l)).S * PERoffset, DS.Supports(wallsupports(l)).S, DS.Supports(wallsupports(l)).IsActive, mystring, kH, SectIndex, StrutSect, UseHYDwale, iHYDwale, ForceCustomStrutLocations, dxUser, dyUser, P3, Force45Deg)
 
                                 iz = WLS.Count - 1
 

@@ -1397,7 +1397,7 @@ stopfunction:
         ''' </summary>
         Public Sub ImportRoadsFromDxf(ByRef P3 As Project3D_Deep, ByRef CoordinatesUtm As FRM_CoordinatesUtm, ByRef doc As netDxf.DxfDocument, ByRef strFileName As String)
             Dim importdxf As New netDXF_IO_DX
-            Dim tempobc As New classEntitiesCollection
+            Dim tempobc As New CalnotoCad.classEntitiesCollection
             importdxf.importEntities(tempobc, doc, "Model")
             Dim Type As Integer = 0
             Dim filter = ""
@@ -1441,7 +1441,7 @@ stopfunction:
         End Sub
         Public Shared Function ImportAlignmentsFromDxf(ByRef doc As netDxf.DxfDocument, ByRef strFileName As String, ByRef FilterByLayerName As Boolean, ByRef layerName As String) As List(Of CalnotoCad.sPolylineType)
             Dim importdxf As New netDXF_IO_DX
-            Dim tempobc As New classEntitiesCollection
+            Dim tempobc As New CalnotoCad.classEntitiesCollection
 
             Dim readPolylinesList As New List(Of CalnotoCad.sPolylineType)
             importdxf.importEntities(tempobc, doc, "Model")

@@ -34,4 +34,13 @@ Partial Module MOD_ConcreteDetailSection
         WSHAPE_U_OPEN
     End Enum
 End Module
+Partial Module MOD_ConcreteDetailSection
+    ' PrestressParameters.PrestressType codes, in the order of the section sub-type box:
+    ' non-prestressed, prestressed only, mixed.
+    Public Enum PrestressType
+        Reinforced = 0
+        PrestressedOnly = 1
+        HybridReinfAndPrestress = 2
+    End Enum
+End Module
 End Namespace

@@ -33,6 +33,9 @@ Partial Module MOD_DesignSectionClass
     Public Class SHAPE
         ' The shape code of strut plates and strut transitions for a circular section.
         Public Const Circle As Integer = MOD_HydraulicStruts.StrutShape.Circular
+        ' DesignSection.ShapeType codes: 1 box excavation, 2 circular excavation.
+        Public Const Rectangular As Integer = 1
+        Public Const Circular As Integer = 2
         Public Enum enumShape
             CUSTOM = -1 ' custom steel sections keep their base Type and carry IsCustom instead
             PIPE = 1 ' SteelBeam.Type codes

@@ -139,7 +139,7 @@ Partial Module MOD_DesignSectionClass
         ''' </summary>
         Public Function ReturnSupportStatisticalResults(ByVal iSP As Integer, ByVal iStage As Integer, ByRef Sname As String) As Double()
             If iStage < 0 Then iStage = StageCur
-            Sname = "Support " & Supports(iSP).Name & " stage " & iStage & ": statistical reaction"
+            Sname = "Support " & Supports(iSP).Tag & " stage " & iStage & ": statistical reaction"
             If Not STAT_Use Then Return Nothing
             Dim ST As MOD_StageClass.Stage = Stages(iStage)
             If ST.STAT Is Nothing Then Return Nothing

@@ -546,7 +546,7 @@ Partial Module MOD_DrawHelicalPileResults
 
             ' Rounding and units come from Project3D.GeneralInfo here, whereas Draw_PileCap_Moment
             ' uses the ProjectInformation it is given.
-            Call Draw_Along_Points(g, W, MyG, SCLDraw, Xo, Yo, MyFillBrush, Pens.Black, Offset, M_TOP, M_BOT, Project3D.GeneralInfo.RoundM, Project3D.GeneralInfo.UnitM, False)
+            Call Draw_Along_Points(g, W, MyG, SCLDraw, Xo, Yo, MyFillBrush, Pens.Black, Offset, M_TOP, M_BOT, Project3D.GeneralInfo.RoundM, Project3D.GeneralInfo.UnitM, False, True)
 
 L0:
 
@@ -596,7 +596,7 @@ L0:
             End Select
 
             ' The first pass draws the positive cap diagram in the red 2-pixel pen.
-            Call Draw_Along_Points(g, W, MyG, SCLDraw, Xo, Yo, MyFillBrush, CapColor, Offset, M_TOP, M_BOT, MyI.RoundM, MyI.UnitM, False)
+            Call Draw_Along_Points(g, W, MyG, SCLDraw, Xo, Yo, MyFillBrush, CapColor, Offset, M_TOP, M_BOT, MyI.RoundM, MyI.UnitM, False, True)
 
             ' The same arrays are refilled with the negated values for a mirrored second pass.
             ' This must happen after the first Draw_Along_Points call, which reads the positive

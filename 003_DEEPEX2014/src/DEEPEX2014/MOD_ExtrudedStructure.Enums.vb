@@ -18,8 +18,13 @@ Partial Module MOD_ExtrudedStructure
         U_kN_m2_Pa
         U_kips_ft2
     End Enum
-    Public Enum _3DOBj
-        MeshUndump
-    End Enum
+    ' Reads back a mesh that the 3D model export serialized (SerializableMeshInfo, binary form).
+    Public NotInheritable Class _3DOBj
+        Public Shared Function MeshUndump(ByVal fileName As String) As SerializableMeshInfo
+            Using fs As New IO.FileStream(fileName, IO.FileMode.Open, IO.FileAccess.Read)
+                Return CType(New Runtime.Serialization.Formatters.Binary.BinaryFormatter().Deserialize(fs), SerializableMeshInfo)
+            End Using
+        End Function
+    End Class
 End Module
 End Namespace

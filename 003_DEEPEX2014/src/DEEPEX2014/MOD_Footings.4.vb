@@ -461,7 +461,7 @@ Partial Module MOD_Footings
         ''' <summary>
         ''' Plan view. One scale, SCLP, serves both axes, and y is flipped through Ymax.
         ''' </summary>
-        Sub DrawPlan(ByRef g As Graphics, ByRef Fcolor As System.Drawing.Color, _
+        Overloads Sub DrawPlan(ByRef g As Graphics, ByRef Fcolor As System.Drawing.Color, _
                      ByRef MyN As Integer, ByRef MyG As GraphSetting, _
                      ByRef MyXo As Integer, ByRef MyYo As Integer, ByRef SCLP As Double, _
                      ByRef ShowLoads As Boolean, ByRef ShowName As Boolean, _

@@ -216,7 +216,7 @@ Partial Module MOD_Footings
                     ' failing pile. The piles read before the failure still count, and the other
                     ' footings are unaffected.
                     Try
-                        For Each P In F.Piles
+                        For Each P As FootingPile In F.Piles
                             Vmax = Math.Max(Vmax, Math.Sqrt(P.MyPile.MyRes.StressPoints(MySI).PYpileRES(0).VBOT_XX ^ 2 + P.MyPile.MyRes.StressPoints(MySI).PYpileRES(0).VBOT_YY ^ 2)) + 0.25 * Math.Abs(Math.Cos(RAD(P.MyPile.MyPile.Angle)) * P.MyPile.MyRes.StressPoints(MySI).PYpileRES(0).Paxial)
                         Next
                     Catch ex As Exception
@@ -338,7 +338,7 @@ Partial Module MOD_Footings
         Public Sub DrawBotRebars3D(ByRef g As Graphics, ByRef MyG As GraphSetting, ByRef Xo As Integer, ByRef Yo As Integer, ByRef MyColor As Color)
             For Each S In SlabStrips
                 For Each s1 In S.Strips
-                    For Each R In s1.RPLACEDbot
+                    For Each R As MOD_SlabStrip.Rebar3D In s1.RPLACEDbot
                         Call DrawRebar3D(R, g, MyG, Xo, Yo, MyColor)
                     Next
                 Next
@@ -348,7 +348,7 @@ Partial Module MOD_Footings
         Public Sub DrawTopRebars3D(ByRef g As Graphics, ByRef MyG As GraphSetting, ByRef Xo As Integer, ByRef Yo As Integer, ByRef MyColor As Color)
             For Each S In SlabStrips
                 For Each s1 In S.Strips
-                    For Each R In s1.RPLACEDtop
+                    For Each R As MOD_SlabStrip.Rebar3D In s1.RPLACEDtop
                         Call DrawRebar3D(R, g, MyG, Xo, Yo, MyColor)
                     Next
                 Next
@@ -398,7 +398,7 @@ Partial Module MOD_Footings
         Public Sub DrawBotRebars3Dname(ByRef g As Graphics, ByRef MyG As GraphSetting, ByRef Xo As Integer, ByRef Yo As Integer, ByRef MyBrush As Brush)
             For Each S In SlabStrips
                 For Each s1 In S.Strips
-                    For Each R In s1.RPLACEDbot
+                    For Each R As MOD_SlabStrip.Rebar3D In s1.RPLACEDbot
                         Call DrawRebar3Dname(R, g, MyG, Xo, Yo, MyBrush, -10)
                         ' Only the first placed bar of each strip segment is labelled. Bottom
                         ' labels use -10 and top labels +10, so the two sets fall on opposite
@@ -412,7 +412,7 @@ Partial Module MOD_Footings
         Public Sub DrawTopRebars3Dname(ByRef g As Graphics, ByRef MyG As GraphSetting, ByRef Xo As Integer, ByRef Yo As Integer, ByRef MyBrush As Brush)
             For Each S In SlabStrips
                 For Each s1 In S.Strips
-                    For Each R In s1.RPLACEDtop
+                    For Each R As MOD_SlabStrip.Rebar3D In s1.RPLACEDtop
                         Call DrawRebar3Dname(R, g, MyG, Xo, Yo, MyBrush, 10)
                         Exit For
                     Next

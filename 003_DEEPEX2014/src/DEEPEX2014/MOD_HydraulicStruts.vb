@@ -458,7 +458,7 @@ Partial Public Module MOD_HydraulicStruts
         ''' Writes the strut as text for the saved project. Nothing in the output labels the fields,
         ''' so the reader must match this field order and these MyVER gates exactly.
         ''' </summary>
-        Public Function ToString(ByRef DIVS As String, ByRef MyVER As Double) As String
+        Public Overloads Function ToString(ByRef DIVS As String, ByRef MyVER As Double) As String
 
             ' A blank name is stored back on the object as a single space, so the first line never
             ' has an empty field.

@@ -67,6 +67,37 @@ Partial Module MOD_InclinoViewer
         End Sub
 
         ''' <summary>
+        ''' Writes one element whose children are the fields ReadFromXML reads back; the image itself
+        ''' stays in the site's _IMAGES folder and only its relative path is written.
+        ''' </summary>
+        Public Sub WriteToXml(ByRef w As XmlWriter, ByVal iD As String)
+            w.WriteStartElement("SiteImage")
+            w.WriteAttributeString("id", iD)
+            w.WriteElementString("UseImage", CStr(UseImage))
+            w.WriteElementString("ImageRelPath", ImageRelPath)
+            w.WriteElementString("Type", CStr(Type))
+            w.WriteElementString("Xp", CStr(Xp))
+            w.WriteElementString("Yp", CStr(Yp))
+            w.WriteElementString("Xref", CStr(Xref))
+            w.WriteElementString("Yref", CStr(Yref))
+            w.WriteElementString("Xp2", CStr(Xp2))
+            w.WriteElementString("Yp2", CStr(Yp2))
+            w.WriteElementString("Xref2", CStr(Xref2))
+            w.WriteElementString("Yref2", CStr(Yref2))
+            w.WriteElementString("XaxisAngle", CStr(XaxisAngle))
+            w.WriteElementString("Scale", CStr(Scale))
+            w.WriteElementString("ScaleResultRatio", CStr(ScaleResultRatio))
+            w.WriteElementString("MarkerSize", CStr(MarkerSize))
+            w.WriteElementString("ShowPolar", CStr(ShowPolar))
+            w.WriteElementString("ImageIsDXF", CStr(ImageIsDXF))
+            w.WriteElementString("UsePixelScale", CStr(UsePixelScale))
+            w.WriteElementString("RefLat", CStr(RefLat))
+            w.WriteElementString("RefLng", CStr(RefLng))
+            w.WriteElementString("Azimuth", CStr(Azimuth))
+            w.WriteEndElement()
+        End Sub
+
+        ''' <summary>
         ''' Replaces the selection with the hit test at x, y. Every inclinometer not under the point
         ''' is deselected.
         ''' </summary>

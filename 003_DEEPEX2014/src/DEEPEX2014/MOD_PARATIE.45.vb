@@ -188,7 +188,7 @@ Partial Module MOD_PARATIE
                         Case "rightwall"
                             Windex = 1
                     End Select
-                    Dim Done As Boolean = ReadThrustResultsAll(wl, DS, Windex)
+                    ReadThrustResultsAll(wl, DS, Windex)
             End Select
 
         End Function

@@ -669,7 +669,7 @@ Namespace DEEPEX2014
             Xp(0) = MySP.X - Math.Max(MySP.Z - BaseEl, 0.0) * Math.Tan(Math.PI / 2.0 - Ang)
             Zp(0) = MySP.Z - Math.Max(MySP.Z - BaseEl, 0.0)
 
-            Dim SurfEL, ZlimSkin, CmultUse, DFRmultUse, aAdh, tfLim, SNlim, SVlim, SHlim, tfLimFr, tfLimC, dQ, Deq, gTip, qTip, Atip, Qtip As Double
+            Dim SurfEL, ZlimSkin, CmultUse, DFRmultUse, aAdh, tfLim, SNlim, SVlim, SHlim, tfLimFr, tfLimC, dQ, Deq, gTip, qTip, Atip, QtipF As Double
             Dim TipXML As MyXML_Result
 
             YW = Water_EL(MyN, GWT, Xp(0), MyW.X, DS.Staging(0).S(MyN))
@@ -834,12 +834,12 @@ Namespace DEEPEX2014
                             Atip = (P3.Struts([iS]).BM.D ^ 2 - (P3.Struts([iS]).BM.D - P3.Struts([iS]).BM.tP * 2.0) ^ 2) * Math.PI / (4.0 * ConvLD ^ 2)
                         End If
                     End If
-                    ' Tip resistance is added only for support type 2. For other types Qtip stays
+                    ' Tip resistance is added only for support type 2. For other types QtipF stays
                     ' 0.
-                    Qtip = Atip * qTip
+                    QtipF = Atip * qTip
                 End If
 
-                Qult += Qtip
+                Qult += QtipF
             End If
 
             PILE_FindAxialCapacity = Qult

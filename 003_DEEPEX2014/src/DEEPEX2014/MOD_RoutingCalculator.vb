@@ -1114,11 +1114,11 @@ Public Module MOD_RoutingCalculator
 
             Dim FirstX As Double = 0.0
 
-            Dim LastX As Double = FindXmax(L)
+            Dim LastX As Double = RailTravelSegment.FindXmax(L)
             o.TotalTravelTime = 0
             o.AverageSpeed = 0
-            Dim ifirst As Integer = FindFirstStationIndex(L)
-            Dim ilast As Integer = FindLastStationIndex(L)
+            Dim ifirst As Integer = RailTravelSegment.FindFirstStationIndex(L)
+            Dim ilast As Integer = RailTravelSegment.FindLastStationIndex(L)
 
             ' The stop point sits this far before the end of each station segment: 5 m, or 15 ft
             ' in English units.
@@ -1140,8 +1140,8 @@ Public Module MOD_RoutingCalculator
             End If
             'first segment
 
-            Dim indxx As Integer = FindStartIndexAtX(L, FirstX)
-            Dim indxLast As Integer = FindNextStationIndex(L, indxx)
+            Dim indxx As Integer = RailTravelSegment.FindStartIndexAtX(L, FirstX)
+            Dim indxLast As Integer = RailTravelSegment.FindNextStationIndex(L, indxx)
             If indxLast < 0 Then
                 indxLast = L.Count - 1
             End If
@@ -1190,7 +1190,7 @@ Public Module MOD_RoutingCalculator
                 TstartSe = TendsegX
 
                 indxx = indxLast
-                indxLast = FindNextStationIndex(L, indxx)
+                indxLast = RailTravelSegment.FindNextStationIndex(L, indxx)
 
             End While
 

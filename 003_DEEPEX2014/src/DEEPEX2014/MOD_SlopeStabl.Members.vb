@@ -304,6 +304,35 @@ Partial Module MOD_SlopeStabl
             TS.Property1(0) = FS
         End Sub
 
+        ''' <summary>Base normal and shear stresses of every slice at the factor of safety FS.</summary>
+        Public Shared Sub GenerateSliceBaseStresses(ByRef SL() As SlopeSlice, ByVal FS As Double)
+            If SL Is Nothing Then Exit Sub
+            For i As Integer = 0 To SL.GetUpperBound(0)
+                SL(i).GenerateNormalStresses(FS)
+            Next
+        End Sub
+
+        ''' <summary>
+        ''' Heights of the interslice forces, slice by slice in the sliding direction: each slice
+        ''' takes the height its upslope neighbour found for their common side (for DR_Side &lt;= 0
+        ''' from the first slice to the last, else from the last to the first).
+        ''' </summary>
+        Public Shared Sub GenerateIntersliceLocations(ByRef SL() As SlopeSlice, ByVal DR_Side As Integer)
+            If SL Is Nothing Then Exit Sub
+            Dim N As Integer = SL.GetUpperBound(0)
+            If DR_Side <= 0 Then
+                For i As Integer = 0 To N
+                    SL(i).IntersliceForceLocation(SL(i).ZeiL, False, DR_Side)
+                    If i < N Then SL(i + 1).ZeiL = SL(i).ZeiR
+                Next
+            Else
+                For i As Integer = N To 0 Step -1
+                    SL(i).IntersliceForceLocation(SL(i).ZeiR, False, DR_Side)
+                    If i > 0 Then SL(i - 1).ZeiR = SL(i).ZeiL
+                Next
+            End If
+        End Sub
+
     End Class
 
 End Module

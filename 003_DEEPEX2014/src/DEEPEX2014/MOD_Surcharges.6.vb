@@ -17,7 +17,7 @@ Partial Module MOD_Surcharges
         Dim DELTAX As Double = 0.5
         If P3.GeneralInfo.UnitSystem > 1 Then DELTAX = 0.2
         S1.RedimStages(MyN)
-        S1.SetActive(MyN) = True
+        S1.SetActive(MyN, True)
         S1.X1 = L.X - DELTAX / 2
         S1.X2 = L.X + DELTAX / 2
         'Truncature to wall width limits

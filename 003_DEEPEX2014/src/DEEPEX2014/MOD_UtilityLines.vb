@@ -1798,7 +1798,7 @@ Public Module MOD_UtilityLines
                     ' The bolt is active from the activation stage of its section up to nST1.
                     Bx.SetActive(nST, nST1)
                     Bx.angleZ = angZdeg
-                    Dim NN As Node3D = Bx.GetEndNodeFromDirectionVector(Lfree)
+                    Dim NN As MOD_NodeClass.NODE = Bx.GetEndNodeFromDirectionVector(Lfree)
                     Bx.DrawNodes(1) = New Node3D(NN.X, NN.Y, NN.Y)
                     Bx.DrawNodes(2) = New Node3D(Bx.X_END.X, Bx.X_END.Y, Bx.X_END.Y)
                     BL.Add(Bx)

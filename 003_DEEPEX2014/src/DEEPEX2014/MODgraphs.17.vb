@@ -8,7 +8,7 @@ Partial Module MODgraphs
     ''' Draws series VAL against depths Yval beside the wall, pairing VAL(i) with Yval(i). Values
     ''' are divided by DIV for both position and labels, and iRound sets the decimals shown.
     ''' </summary>
-    Sub Draw_NewSingleArrayGraph(ByRef g As Graphics, ByRef VAL() As Double, ByRef Yval() As Double, ByRef DIV As Double, ByRef MyG As GraphSetting, ByRef MyDS As DataSeriesSettings, ByRef SCLDraw As Double, ByRef Xplot As Double, ByVal Xo As Double, ByVal Yo As Double, ByRef Show_MinMaxB As Boolean, ByRef UnitS As String, ByRef Type As Integer, ByRef MyFillBrush As Brush, ByRef TurnValuesToPositive As Boolean, ByRef MyGS As GraphSetting, ByRef iRound As Integer, ByRef MyFont As System.Drawing.Font)
+    Sub Draw_NewSingleArrayGraph(ByRef g As Graphics, ByRef VAL() As Double, ByRef Yval() As Double, ByRef DIV As Double, ByRef MyG As GraphSetting, ByRef MyDS As DataSeriesSettings, ByRef SCLDraw As Double, ByVal Xplot As Double, ByVal Xo As Double, ByVal Yo As Double, ByRef Show_MinMaxB As Boolean, ByRef UnitS As String, ByRef Type As Integer, ByRef MyFillBrush As Brush, ByRef TurnValuesToPositive As Boolean, ByRef MyGS As GraphSetting, ByRef iRound As Integer, ByRef MyFont As System.Drawing.Font)
 
         Dim i, j, k As Integer
         Dim Mypen As New System.Drawing.Pen(Drawing.Color.Black)

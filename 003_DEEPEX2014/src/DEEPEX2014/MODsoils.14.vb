@@ -11,13 +11,13 @@ Partial Module MODsoils
 
     Partial Class Soil
 
-        Public Shared Sub ReadXMLarray(ByRef wn As Xml.XmlNodeList, ByRef S As List(Of Soil), OptForceNewTags As Boolean)
+        Public Shared Sub ReadXMLarray(ByRef wn As System.Xml.XmlNodeList, ByRef S As List(Of Soil), OptForceNewTags As Boolean)
 
             S.Clear()
             Dim sj As Integer = -1
             Dim iSoil As Integer = -1
 
-            For Each n As Xml.XmlNode In wn
+            For Each n As System.Xml.XmlNode In wn
 
                 Select Case n.LocalName
                     Case "nSoils"
@@ -53,14 +53,14 @@ Partial Module MODsoils
             ResetKoForClaysIfZero(S)
 
         End Sub
-        Public Shared Sub ReadXMLarrayFromGeo(ByRef wn As Xml.XmlNodeList, ByRef S As List(Of Soil))
+        Public Shared Sub ReadXMLarrayFromGeo(ByRef wn As System.Xml.XmlNodeList, ByRef S As List(Of Soil))
 
             S.Clear()
 
             Dim sj As Integer = -1
             Dim iSoil As Integer = -1
 
-            For Each n As Xml.XmlNode In wn
+            For Each n As System.Xml.XmlNode In wn
 
                 Select Case n.LocalName
                     Case "nSoils"

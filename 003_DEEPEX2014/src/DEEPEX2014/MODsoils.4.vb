@@ -58,7 +58,7 @@ Partial Module MODsoils
                         Dim VER As Double
 
                         '\\\1: VERSIONE
-                        VER = For_Next.GetTextToCharNew(e, INDEX, DIVS)
+                        VER = GetTextToCharNew(e, INDEX, DIVS)
 
                         '\\\2: Unit System
                         ToSistema = GetTextToCharNew(e, INDEX, vbNewLine)

@@ -76,9 +76,6 @@ Partial Module MODsoils
     Public Enum Soil_Type_Info
         GeoGridSoil
     End Enum
-    Public Enum For_Next
-        GetTextToCharNew
-    End Enum
     Public Enum Define_p_yCurveMethods
         API
     End Enum

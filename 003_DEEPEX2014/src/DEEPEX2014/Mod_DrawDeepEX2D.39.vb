@@ -53,7 +53,7 @@ Partial Module MOD_DrawDeepEX2D
 
 
             Select Case TP.Shape
-                Case MOD_DesignSectionClass.SHAPE.Rectangular
+                Case MOD_SegmentalLining.SEGMENT_SHAPE.Rectangular
                     p(0).X = OR_IN * Math.Cos(BA1)
                     p(1).X = p(0).X
                     p(2).X = OR_IN * Math.Cos(ba2)
@@ -68,7 +68,7 @@ Partial Module MOD_DrawDeepEX2D
                     p(1).Z = p(0).Z
                     p(2).Z = OR_IN * Math.Sin(ba2)
                     p(3).Z = p(2).Z
-                Case MOD_DesignSectionClass.SHAPE.Tapered
+                Case MOD_SegmentalLining.SEGMENT_SHAPE.Trapezoidal_Bottom
                     Dim TAPEROFFSETL As Double = 0
                     Dim TAPEROFFSETR As Double = 0
                     Select Case TP.TAPER_DEFINITION

@@ -383,7 +383,7 @@ Partial Module MODgraphs
     ''' drawn when MarkStyle is 0 or less. With ReverseY, depth is measured down from Ymax;
     ''' otherwise it is measured from Ymin.
     ''' </summary>
-    Public Sub Draw_NewSingleMarker(ByRef g As System.Drawing.Graphics, ByRef VAL As Double, ByRef Yval As Double, ByRef DIV As Double, ByRef MyG As GraphSetting, ByRef MyDS As DataSeriesSettings, ByRef SCLDraw As Double, ByRef Xplot As Double, ByVal Xo As Double, ByVal Yo As Double, ByRef Show_MinMaxB As Boolean, ByRef UnitS As String, ByRef Type As Integer, ByRef UnitY As String, ByRef MyGS As GraphSetting, ByRef iRound As Integer, ByRef MyFont As Font, ByRef ShowVAL As Boolean, ByRef AddText As String)
+    Public Sub Draw_NewSingleMarker(ByRef g As System.Drawing.Graphics, ByRef VAL As Double, ByRef Yval As Double, ByRef DIV As Double, ByRef MyG As GraphSetting, ByRef MyDS As DataSeriesSettings, ByRef SCLDraw As Double, ByVal Xplot As Double, ByVal Xo As Double, ByVal Yo As Double, ByRef Show_MinMaxB As Boolean, ByRef UnitS As String, ByRef Type As Integer, ByRef UnitY As String, ByRef MyGS As GraphSetting, ByRef iRound As Integer, ByRef MyFont As Font, ByRef ShowVAL As Boolean, ByRef AddText As String)
         Dim MyPen As New System.Drawing.Pen(Drawing.Color.Black)
         MyPen = MyDS.MyPen
         ' MyPen refers to the series pen itself, so this minimum width of 1 stays on MyDS.MyPen

@@ -87,7 +87,7 @@ Partial Friend Class systematicInteractor
                     ' Circular ring results are smoothed right after that tunnel's lines are read;
                     ' other shapes keep the raw values.
                     Dim mytunnelSection As TunnelSection = TunnelSection.ReturnBasedOnTag(DS.TunnelInstances(j).SectionTag, Project3D.TunnelSections)
-                    If mytunnelSection.SHAPE_TYPE = ModelType.TunnelGeoType.CircularRing Then
+                    If mytunnelSection.SHAPE_TYPE = TunnelSection.SHAPE_CIRCULAR Then
                         For k = 0 To DS.TunnelInstances(j).TunnelResults.Count - 1
                             DS.TunnelInstances(j).TunnelResults(k).SmoothStressRing()
                         Next

@@ -43,7 +43,7 @@ Partial Class systematicInteractor
 
                 ' The free and fixed points are measured from startX/startZ after this loop, so
                 ' they follow whatever start point results from the tunnel linings.
-                If ItemTypeFromTag(SUP.ConnectStartItemTag) = MOD_3D_Project.Project3D.Enumerations.StyleItems.Tunnel Then
+                If DesignSectionTagManager.ItemTypeFromTag(SUP.ConnectStartItemTag) = MOD_3D_Project.Project3D.Enumerations.StyleItems.Tunnel Then
                     For dd = 0 To tunnels.Count - 1
                         Call tunnels(dd).adjustPointOnExLining(startX, startZ)
                     Next

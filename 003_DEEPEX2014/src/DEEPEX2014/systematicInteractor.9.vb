@@ -15,7 +15,7 @@ Namespace DEEPEX2014
 Partial Class systematicInteractor
     ''' <summary>
     ''' Writes one material line for layer i from the parameters of Mysoils(id). Nothing is written
-    ''' when Model or FE_HardeningSoil_Solution matches no branch. SoilType 0 lines never carry a
+    ''' when Model or DS.FE_HardeningSoil_Solution matches no branch. SoilType 0 lines never carry a
     ''' tension flag.
     ''' </summary>
     Sub simplifiedAnalysisCorellatedMaterials(i As Integer, id As Integer, ByVal outputfile As StreamWriter)
@@ -30,24 +30,24 @@ Partial Class systematicInteractor
         If Mysoils(id).SoilType = 0 Then
             ' Models 0 and 2 share the same Mohr-Coulomb line.
             If Mysoils(id).Model = 0 Or Mysoils(id).Model = 2 Then
-                outputfile.WriteLine("MohrCoulombOpt " & i & " " & Mysoils(id).E & " " & Mysoils(id).v & " " & Mysoils(id).c * ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & "drained ")
+                outputfile.WriteLine("MohrCoulombOpt " & i & " " & Mysoils(id).E & " " & Mysoils(id).v & " " & Mysoils(id).c * DS.ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & "drained ")
             ElseIf Mysoils(id).Model = 1 Then
-                If FE_HardeningSoil_Solution = 0 Then
+                If DS.FE_HardeningSoil_Solution = 0 Then
                     ' The unloading stiffness is rEur times E. For example, rEur 3 with E 20000
                     ' gives 60000.
-                    outputfile.WriteLine("ExponentialOpt " & i & " " & Mysoils(id).E * 2 * contraction & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Mysoils(id).v & " " & Mysoils(id).c * ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & "drained ")
-                ElseIf FE_HardeningSoil_Solution = 1 Then
+                    outputfile.WriteLine("ExponentialOpt " & i & " " & Mysoils(id).E * 2 * contraction & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Mysoils(id).v & " " & Mysoils(id).c * DS.ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & "drained ")
+                ElseIf DS.FE_HardeningSoil_Solution = 1 Then
                     yAngle = Min(Max(5, Mysoils(id).yAngle), Mysoils(id).FR)
-                    outputfile.WriteLine("HardeningSmoothOpt " & i & " " & Mysoils(id).E & " " & Mysoils(id).E & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Mysoils(id).v & " " & Mysoils(id).c * ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & Mysoils(id).RFhs & " drained ")
-                ElseIf FE_HardeningSoil_Solution = 2 Then
+                    outputfile.WriteLine("HardeningSmoothOpt " & i & " " & Mysoils(id).E & " " & Mysoils(id).E & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Mysoils(id).v & " " & Mysoils(id).c * DS.ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & Mysoils(id).RFhs & " drained ")
+                ElseIf DS.FE_HardeningSoil_Solution = 2 Then
                     ' HardeningOpt and HardeningSmallOpt use a floor of 10 instead of 5, so yAngle
                     ' has to be reclamped here.
                     yAngle = Min(Max(10, Mysoils(id).yAngle), Mysoils(id).FR)
-                    outputfile.WriteLine("HardeningOpt " & i & " " & Mysoils(id).E & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Mysoils(id).v & " " & Mysoils(id).c * ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & Mysoils(id).RFhs & " drained ")
+                    outputfile.WriteLine("HardeningOpt " & i & " " & Mysoils(id).E & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Mysoils(id).v & " " & Mysoils(id).c * DS.ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & Mysoils(id).RFhs & " drained ")
                 End If
             ElseIf Mysoils(id).Model = 3 Then
                 yAngle = Min(Max(10, Mysoils(id).yAngle), Mysoils(id).FR)
-                outputfile.WriteLine("HardeningSmallOpt " & i & " " & Mysoils(id).E & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Mysoils(id).Go & " " & Mysoils(id).g70 & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Mysoils(id).v & " " & Mysoils(id).c * ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & Mysoils(id).RFhs & " drained ")
+                outputfile.WriteLine("HardeningSmallOpt " & i & " " & Mysoils(id).E & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Mysoils(id).Go & " " & Mysoils(id).g70 & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Mysoils(id).v & " " & Mysoils(id).c * DS.ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & Mysoils(id).RFhs & " drained ")
             End If
         ElseIf Mysoils(id).SoilType = 1 Then
             If Mysoils(id).IsUndrained = True Then
@@ -60,66 +60,66 @@ Partial Class systematicInteractor
                 Dim cmax = 300 * (0.5 - Min(0.495, Mysoils(id).v)) * Eoed / (1 + Mysoils(id).v)
                 Dim tension As Integer
                 ' The flag is inverted: mode 0 writes 1 and any other mode writes 0.
-                If FE_TensionCutoffMode = 0 Then tension = 1 Else tension = 0
+                If DS.FE_TensionCutoffMode = 0 Then tension = 1 Else tension = 0
                 If Mysoils(id).UnDrainedType = 1 Then
                     If Mysoils(id).Model = 0 Or Mysoils(id).Model = 2 Then
                         ' UnDrainedType 1 writes Su, scaled by ConvC like c, as the cohesion, with
                         ' friction and dilatancy fixed at 0.1.
-                        outputfile.WriteLine("MohrCoulombOpt " & i & " " & Mysoils(id).E & " " & Min(0.495, Mysoils(id).v) & " " & Mysoils(id).Su * ProjectInfo.ConvC & " " & 0.1 & " " & 0.1 & " " & "undrained " & cmax & " " & tension)
+                        outputfile.WriteLine("MohrCoulombOpt " & i & " " & Mysoils(id).E & " " & Min(0.495, Mysoils(id).v) & " " & Mysoils(id).Su * DS.ProjectInfo.ConvC & " " & 0.1 & " " & 0.1 & " " & "undrained " & cmax & " " & tension)
                     ElseIf Mysoils(id).Model = 1 Then
-                        If FE_HardeningSoil_Solution = 0 Then
-                            outputfile.WriteLine("ExponentialOpt " & i & " " & Mysoils(id).E * 2 * contraction & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Min(0.495, Mysoils(id).v) & " " & Mysoils(id).Su * ProjectInfo.ConvC & " " & 0.1 & " " & 0.1 & " " & "undrained " & cmax & " " & tension)
-                        ElseIf FE_HardeningSoil_Solution = 1 Then
+                        If DS.FE_HardeningSoil_Solution = 0 Then
+                            outputfile.WriteLine("ExponentialOpt " & i & " " & Mysoils(id).E * 2 * contraction & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Min(0.495, Mysoils(id).v) & " " & Mysoils(id).Su * DS.ProjectInfo.ConvC & " " & 0.1 & " " & 0.1 & " " & "undrained " & cmax & " " & tension)
+                        ElseIf DS.FE_HardeningSoil_Solution = 1 Then
                             ' The hardening lines end with cmax and carry no tension flag. Only
                             ' MohrCoulombOpt and ExponentialOpt append it.
-                            outputfile.WriteLine("HardeningSmoothOpt " & i & " " & Mysoils(id).E & " " & Mysoils(id).E & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Min(0.495, Mysoils(id).v) & " " & Mysoils(id).Su * ProjectInfo.ConvC & " " & 0.1 & " " & 0.1 & " " & Mysoils(id).RFhs & " " & "undrained " & cmax)
-                        ElseIf FE_HardeningSoil_Solution = 2 Then
-                            outputfile.WriteLine("HardeningOpt " & i & " " & Mysoils(id).E & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Min(0.495, Mysoils(id).v) & " " & Mysoils(id).Su * ProjectInfo.ConvC & " " & 0.1 & " " & 0.1 & " " & Mysoils(id).RFhs & " " & "undrained " & cmax)
+                            outputfile.WriteLine("HardeningSmoothOpt " & i & " " & Mysoils(id).E & " " & Mysoils(id).E & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Min(0.495, Mysoils(id).v) & " " & Mysoils(id).Su * DS.ProjectInfo.ConvC & " " & 0.1 & " " & 0.1 & " " & Mysoils(id).RFhs & " " & "undrained " & cmax)
+                        ElseIf DS.FE_HardeningSoil_Solution = 2 Then
+                            outputfile.WriteLine("HardeningOpt " & i & " " & Mysoils(id).E & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Min(0.495, Mysoils(id).v) & " " & Mysoils(id).Su * DS.ProjectInfo.ConvC & " " & 0.1 & " " & 0.1 & " " & Mysoils(id).RFhs & " " & "undrained " & cmax)
                         End If
                     ElseIf Mysoils(id).Model = 3 Then
                         ' Poisson's ratio is written here without the 0.495 cap that the other
                         ' undrained lines apply.
-                        outputfile.WriteLine("HardeningSmallOpt " & i & " " & Mysoils(id).E & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Mysoils(id).Go & " " & Mysoils(id).g70 & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Mysoils(id).v & " " & Mysoils(id).Su * ProjectInfo.ConvC & " " & 0.1 & " " & 0.1 & " " & Mysoils(id).RFhs & " undrained " & cmax)
+                        outputfile.WriteLine("HardeningSmallOpt " & i & " " & Mysoils(id).E & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Mysoils(id).Go & " " & Mysoils(id).g70 & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Mysoils(id).v & " " & Mysoils(id).Su * DS.ProjectInfo.ConvC & " " & 0.1 & " " & 0.1 & " " & Mysoils(id).RFhs & " undrained " & cmax)
                     End If
                 ElseIf Mysoils(id).UnDrainedType = 0 Then
                     If Mysoils(id).Model = 0 Or Mysoils(id).Model = 2 Then
                         ' UnDrainedType 0 keeps the effective-strength parameters c, FR and yAngle
                         ' but marks the line undrained.
-                        outputfile.WriteLine("MohrCoulombOpt " & i & " " & Mysoils(id).E & " " & Min(0.495, Mysoils(id).v) & " " & Mysoils(id).c * ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & "undrained " & cmax & " " & tension)
+                        outputfile.WriteLine("MohrCoulombOpt " & i & " " & Mysoils(id).E & " " & Min(0.495, Mysoils(id).v) & " " & Mysoils(id).c * DS.ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & "undrained " & cmax & " " & tension)
                     ElseIf Mysoils(id).Model = 1 Then
-                        If FE_HardeningSoil_Solution = 0 Then
-                            outputfile.WriteLine("ExponentialOpt " & i & " " & Mysoils(id).E * 2 * contraction & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Min(0.495, Mysoils(id).v) & " " & Mysoils(id).c * ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & "undrained " & cmax & " " & tension)
-                        ElseIf FE_HardeningSoil_Solution = 1 Then
-                            outputfile.WriteLine("HardeningSmoothOpt " & i & " " & Mysoils(id).E & " " & Mysoils(id).E & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Min(0.495, Mysoils(id).v) & " " & Mysoils(id).c * ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & Mysoils(id).RFhs & " undrained " & cmax)
-                        ElseIf FE_HardeningSoil_Solution = 2 Then
-                            outputfile.WriteLine("HardeningOpt " & i & " " & Mysoils(id).E & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Min(0.495, Mysoils(id).v) & " " & Mysoils(id).c * ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & Mysoils(id).RFhs & " undrained " & cmax)
+                        If DS.FE_HardeningSoil_Solution = 0 Then
+                            outputfile.WriteLine("ExponentialOpt " & i & " " & Mysoils(id).E * 2 * contraction & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Min(0.495, Mysoils(id).v) & " " & Mysoils(id).c * DS.ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & "undrained " & cmax & " " & tension)
+                        ElseIf DS.FE_HardeningSoil_Solution = 1 Then
+                            outputfile.WriteLine("HardeningSmoothOpt " & i & " " & Mysoils(id).E & " " & Mysoils(id).E & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Min(0.495, Mysoils(id).v) & " " & Mysoils(id).c * DS.ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & Mysoils(id).RFhs & " undrained " & cmax)
+                        ElseIf DS.FE_HardeningSoil_Solution = 2 Then
+                            outputfile.WriteLine("HardeningOpt " & i & " " & Mysoils(id).E & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Min(0.495, Mysoils(id).v) & " " & Mysoils(id).c * DS.ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & Mysoils(id).RFhs & " undrained " & cmax)
                         End If
                     ElseIf Mysoils(id).Model = 3 Then
-                        outputfile.WriteLine("HardeningSmallOpt " & i & " " & Mysoils(id).E & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Mysoils(id).Go & " " & Mysoils(id).g70 & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Mysoils(id).v & " " & Mysoils(id).c * ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & Mysoils(id).RFhs & " undrained " & cmax)
+                        outputfile.WriteLine("HardeningSmallOpt " & i & " " & Mysoils(id).E & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Mysoils(id).Go & " " & Mysoils(id).g70 & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Mysoils(id).v & " " & Mysoils(id).c * DS.ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & Mysoils(id).RFhs & " undrained " & cmax)
                     End If
                 End If
             Else
                 Dim tension As Integer
-                If FE_TensionCutoffMode = 0 Then tension = 1 Else tension = 0
+                If DS.FE_TensionCutoffMode = 0 Then tension = 1 Else tension = 0
                 Dim Eoed = Mysoils(id).E / 3 / (1 - 2 * Min(0.495, Mysoils(id).v))
                 Dim cmax = 300 * (0.5 - (Mysoils(id).v)) * Eoed / (1 + Mysoils(id).v)
                 If Mysoils(id).Model = 0 Or Mysoils(id).Model = 2 Then
                     ' In this branch only the Mohr-Coulomb line appends the tension flag after
                     ' "drained".
-                    outputfile.WriteLine("MohrCoulombOpt " & i & " " & Mysoils(id).E & " " & Mysoils(id).v & " " & Mysoils(id).c * ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & "drained " & tension)
+                    outputfile.WriteLine("MohrCoulombOpt " & i & " " & Mysoils(id).E & " " & Mysoils(id).v & " " & Mysoils(id).c * DS.ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & "drained " & tension)
                 ElseIf Mysoils(id).Model = 1 Then
-                    If FE_HardeningSoil_Solution = 0 Then
-                        outputfile.WriteLine("ExponentialOpt " & i & " " & Mysoils(id).E * 2 * contraction & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Mysoils(id).v & " " & Mysoils(id).c * ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & "drained ")
-                    ElseIf FE_HardeningSoil_Solution = 1 Then
+                    If DS.FE_HardeningSoil_Solution = 0 Then
+                        outputfile.WriteLine("ExponentialOpt " & i & " " & Mysoils(id).E * 2 * contraction & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Mysoils(id).v & " " & Mysoils(id).c * DS.ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & "drained ")
+                    ElseIf DS.FE_HardeningSoil_Solution = 1 Then
                         yAngle = Min(Max(5, Mysoils(id).yAngle), Mysoils(id).FR)
-                        outputfile.WriteLine("HardeningSmoothOpt " & i & " " & Mysoils(id).E & " " & Mysoils(id).E & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Mysoils(id).v & " " & Mysoils(id).c * ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & Mysoils(id).RFhs & " drained ")
-                    ElseIf FE_HardeningSoil_Solution = 2 Then
+                        outputfile.WriteLine("HardeningSmoothOpt " & i & " " & Mysoils(id).E & " " & Mysoils(id).E & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Mysoils(id).v & " " & Mysoils(id).c * DS.ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & Mysoils(id).RFhs & " drained ")
+                    ElseIf DS.FE_HardeningSoil_Solution = 2 Then
                         yAngle = Min(Max(10, Mysoils(id).yAngle), Mysoils(id).FR)
-                        outputfile.WriteLine("HardeningOpt " & i & " " & Mysoils(id).E & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Mysoils(id).v & " " & Mysoils(id).c * ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & Mysoils(id).RFhs & " drained ")
+                        outputfile.WriteLine("HardeningOpt " & i & " " & Mysoils(id).E & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Mysoils(id).v & " " & Mysoils(id).c * DS.ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & Mysoils(id).RFhs & " drained ")
                     End If
                 ElseIf Mysoils(id).Model = 3 Then
                     yAngle = Min(Max(10, Mysoils(id).yAngle), Mysoils(id).FR)
-                    outputfile.WriteLine("HardeningSmallOpt " & i & " " & Mysoils(id).E & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Mysoils(id).Go & " " & Mysoils(id).g70 & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Mysoils(id).v & " " & Mysoils(id).c * ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & Mysoils(id).RFhs & " drained ")
+                    outputfile.WriteLine("HardeningSmallOpt " & i & " " & Mysoils(id).E & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Mysoils(id).Go & " " & Mysoils(id).g70 & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Mysoils(id).v & " " & Mysoils(id).c * DS.ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & Mysoils(id).RFhs & " drained ")
                 End If
             End If
         Else
@@ -146,22 +146,22 @@ Partial Class systematicInteractor
             End If
             ' The tension flag is set only after the Hoek-Brown return, so that line never carries
             ' it.
-            If FE_TensionCutoffMode = 0 Then tension = 1 Else tension = 0
+            If DS.FE_TensionCutoffMode = 0 Then tension = 1 Else tension = 0
             If Mysoils(id).Model = 0 Or Mysoils(id).Model = 2 Then
-                outputfile.WriteLine("MohrCoulombOpt " & i & " " & Mysoils(id).E & " " & Mysoils(id).v & " " & Mysoils(id).c * ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & "drained  " & tension)
+                outputfile.WriteLine("MohrCoulombOpt " & i & " " & Mysoils(id).E & " " & Mysoils(id).v & " " & Mysoils(id).c * DS.ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & "drained  " & tension)
             ElseIf Mysoils(id).Model = 1 Then
-                If FE_HardeningSoil_Solution = 0 Then
+                If DS.FE_HardeningSoil_Solution = 0 Then
                     ' The drained ExponentialOpt and hardening lines here omit the tension flag
                     ' that the Mohr-Coulomb line above writes.
-                    outputfile.WriteLine("ExponentialOpt " & i & " " & Mysoils(id).E * 2 * contraction & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Mysoils(id).v & " " & Mysoils(id).c * ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & "drained ")
-                ElseIf FE_HardeningSoil_Solution = 1 Then
-                    outputfile.WriteLine("HardeningSmoothOpt " & i & " " & Mysoils(id).E & " " & Mysoils(id).E & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Mysoils(id).v & " " & Mysoils(id).c * ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & Mysoils(id).RFhs & " drained ")
-                ElseIf FE_HardeningSoil_Solution = 2 Then
-                    outputfile.WriteLine("HardeningOpt " & i & " " & Mysoils(id).E & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Mysoils(id).v & " " & Mysoils(id).c * ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & Mysoils(id).RFhs & " drained ")
+                    outputfile.WriteLine("ExponentialOpt " & i & " " & Mysoils(id).E * 2 * contraction & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Mysoils(id).v & " " & Mysoils(id).c * DS.ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & "drained ")
+                ElseIf DS.FE_HardeningSoil_Solution = 1 Then
+                    outputfile.WriteLine("HardeningSmoothOpt " & i & " " & Mysoils(id).E & " " & Mysoils(id).E & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Mysoils(id).v & " " & Mysoils(id).c * DS.ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & Mysoils(id).RFhs & " drained ")
+                ElseIf DS.FE_HardeningSoil_Solution = 2 Then
+                    outputfile.WriteLine("HardeningOpt " & i & " " & Mysoils(id).E & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Mysoils(id).v & " " & Mysoils(id).c * DS.ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & Mysoils(id).RFhs & " drained ")
                 End If
             ElseIf Mysoils(id).Model = 3 Then
                 yAngle = Min(Max(10, Mysoils(id).yAngle), Mysoils(id).FR)
-                outputfile.WriteLine("HardeningSmallOpt " & i & " " & Mysoils(id).E & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Mysoils(id).Go & " " & Mysoils(id).g70 & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Mysoils(id).v & " " & Mysoils(id).c * ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & Mysoils(id).RFhs & " drained ")
+                outputfile.WriteLine("HardeningSmallOpt " & i & " " & Mysoils(id).E & " " & Mysoils(id).rEur * Mysoils(id).E & " " & Mysoils(id).Go & " " & Mysoils(id).g70 & " " & Mysoils(id).m & " " & Mysoils(id).Pref & " " & Mysoils(id).v & " " & Mysoils(id).c * DS.ProjectInfo.ConvC & " " & Mysoils(id).FR & " " & yAngle & " " & Mysoils(id).RFhs & " drained ")
             End If
         End If
     End Sub

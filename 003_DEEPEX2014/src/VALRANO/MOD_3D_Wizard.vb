@@ -80,17 +80,17 @@ Partial Module MOD_3D_Wizard
                 iWL2B = 0
             End Try
 
-            Gen3D_FullWalesForWall(WP, WLS, Z, iWaleSection, iWP, iSP, nST, MyN0, IsActive, NameChar + "_", iName, UseHYDwales, iHYDwale, P3, False, -1, -1)
+            WizardDeepEX3D.Gen3D_FullWalesForWall(WP, WLS, Z, iWaleSection, iWP, iSP, nST, MyN0, IsActive, NameChar + "_", iName, UseHYDwales, iHYDwale, P3, False, -1, -1)
 
             If Not ForceCustomStrutLocations Then
                 ' The four new wales are taken in order as the sides. iWL2B and iWL2B + 2 carry
                 ' the dy offsets, and iWL2B + 1 and iWL2B + 3 carry the dx offsets.
                 ' Gen3D_FullWalesForWall must have added at least four wales for these indexes to
                 ' exist.
-                Ok1 = Gen3D_DetermineOffsetPointsAlongWale(WLS(iWL2B), NN, NV, Xoff, Space, dy1)
-                Ok2 = Gen3D_DetermineOffsetPointsAlongWale(WLS(iWL2B + 1), NN, NV, Xoff, Space, dx1)
-                Ok3 = Gen3D_DetermineOffsetPointsAlongWale(WLS(iWL2B + 2), NN, NV, Xoff, Space, dy2)
-                Ok4 = Gen3D_DetermineOffsetPointsAlongWale(WLS(iWL2B + 3), NN, NV, Xoff, Space, dx2)
+                Ok1 = WizardDeepEX3D.Gen3D_DetermineOffsetPointsAlongWale(WLS(iWL2B), NN, NV, Xoff, Space, dy1)
+                Ok2 = WizardDeepEX3D.Gen3D_DetermineOffsetPointsAlongWale(WLS(iWL2B + 1), NN, NV, Xoff, Space, dx1)
+                Ok3 = WizardDeepEX3D.Gen3D_DetermineOffsetPointsAlongWale(WLS(iWL2B + 2), NN, NV, Xoff, Space, dy2)
+                Ok4 = WizardDeepEX3D.Gen3D_DetermineOffsetPointsAlongWale(WLS(iWL2B + 3), NN, NV, Xoff, Space, dx2)
 
                 If ForceDiagonalTo45 Then
                     If dy1 IsNot Nothing And dx1 IsNot Nothing Then
@@ -211,12 +211,12 @@ Partial Module MOD_3D_Wizard
             ' Only the dy sides have points. They are respaced for bracing between those two
             ' opposite sides, and then copied to the far side.
             If Ok1 = True And Ok2 = False Then
-                Gen3D_RespaceOffsetsForBracingBetweenTwoSidesOnly(WLS(iWL2B), NN, NV, Space, dy1, dy1.GetUpperBound(0) - 1)
+                WizardDeepEX3D.Gen3D_RespaceOffsetsForBracingBetweenTwoSidesOnly(WLS(iWL2B), NN, NV, Space, dy1, dy1.GetUpperBound(0) - 1)
                 Array_Copy(dy1, dy2, -1)
             End If
 
             If Ok1 = False And Ok2 = True Then
-                Gen3D_RespaceOffsetsForBracingBetweenTwoSidesOnly(WLS(iWL2B + 1), NN, NV, Space, dx1, dx1.GetUpperBound(0) - 1)
+                WizardDeepEX3D.Gen3D_RespaceOffsetsForBracingBetweenTwoSidesOnly(WLS(iWL2B + 1), NN, NV, Space, dx1, dx1.GetUpperBound(0) - 1)
                 Array_Copy(dx1, dx2, -1)
             End If
 
@@ -254,7 +254,7 @@ Partial Module MOD_3D_Wizard
                     iCNT3 = N1 - iSTR2
                     STR3D.Add(New Strut3DD(False, P3))
                     N2 = STR3D.Count - 1
-                    Define_Strut3D(STR3D(N2), NameChar & CStr(iNm_Str), dy1(iSTR2), dx2(iCNT3), True, True, iWL2B, iWL2B + 3, iSTRUTsection, WLS(iWL2B).N1, WLS(iWL2B + 3).N1, Space, MyN0 + N8, StrutSectionType, True, P3)
+                    WizardDeepEX3D.Define_Strut3D(STR3D(N2), NameChar & CStr(iNm_Str), dy1(iSTR2), dx2(iCNT3), True, True, iWL2B, iWL2B + 3, iSTRUTsection, WLS(iWL2B).N1, WLS(iWL2B + 3).N1, Space, MyN0 + N8, StrutSectionType, True, P3)
                     ' The level's stage flags are shifted by MyN0, so IsActive(0) becomes the
                     ' strut's stage MyN0.
                     For I2 = 0 To N8
@@ -277,7 +277,7 @@ Partial Module MOD_3D_Wizard
                     iCNT3 += 1
                     STR3D.Add(New Strut3DD(False, P3))
                     N2 = STR3D.Count - 1
-                    Define_Strut3D(STR3D(N2), NameChar & CStr(iNm_Str), dy1(iSTR2), dx1(iCNT3), True, True, iWL2B, iWL2B + 1, iSTRUTsection, WLS(iWL2B).N1, WLS(iWL2B + 1).N1, Space, MyN0 + N8, StrutSectionType, True, P3)
+                    WizardDeepEX3D.Define_Strut3D(STR3D(N2), NameChar & CStr(iNm_Str), dy1(iSTR2), dx1(iCNT3), True, True, iWL2B, iWL2B + 1, iSTRUTsection, WLS(iWL2B).N1, WLS(iWL2B + 1).N1, Space, MyN0 + N8, StrutSectionType, True, P3)
                     For I2 = 0 To N8
                         STR3D(N2).IsActive(I2 + MyN0) = IsActive(I2)
                     Next
@@ -295,7 +295,7 @@ Partial Module MOD_3D_Wizard
                     iCNT3 = N1 - iSTR2
                     STR3D.Add(New Strut3DD(False, P3))
                     N2 = STR3D.Count - 1
-                    Define_Strut3D(STR3D(N2), NameChar & CStr(iNm_Str), dy2(iSTR2), dx1(iCNT3), True, True, iWL2B + 2, iWL2B + 1, iSTRUTsection, WLS(iWL2B + 2).N1, WLS(iWL2B + 1).N1, Space, MyN0 + N8, StrutSectionType, True, P3)
+                    WizardDeepEX3D.Define_Strut3D(STR3D(N2), NameChar & CStr(iNm_Str), dy2(iSTR2), dx1(iCNT3), True, True, iWL2B + 2, iWL2B + 1, iSTRUTsection, WLS(iWL2B + 2).N1, WLS(iWL2B + 1).N1, Space, MyN0 + N8, StrutSectionType, True, P3)
                     For I2 = 0 To N8
                         STR3D(N2).IsActive(I2 + MyN0) = IsActive(I2)
                     Next
@@ -313,7 +313,7 @@ Partial Module MOD_3D_Wizard
                     iCNT3 = N1 - iSTR2
                     STR3D.Add(New Strut3DD(False, P3))
                     N2 = STR3D.Count - 1
-                    Define_Strut3D(STR3D(N2), NameChar & CStr(iNm_Str), dy2(iSTR2), dx2(iCNT3), True, True, iWL2B + 2, iWL2B + 3, iSTRUTsection, WLS(iWL2B + 2).N1, WLS(iWL2B + 3).N1, Space, MyN0 + N8, StrutSectionType, True, P3)
+                    WizardDeepEX3D.Define_Strut3D(STR3D(N2), NameChar & CStr(iNm_Str), dy2(iSTR2), dx2(iCNT3), True, True, iWL2B + 2, iWL2B + 3, iSTRUTsection, WLS(iWL2B + 2).N1, WLS(iWL2B + 3).N1, Space, MyN0 + N8, StrutSectionType, True, P3)
                     For I2 = 0 To N8
                         STR3D(N2).IsActive(I2 + MyN0) = IsActive(I2)
                     Next
@@ -343,7 +343,7 @@ Partial Module MOD_3D_Wizard
                             iCNT3 = iSTR2
                             STR3D.Add(New Strut3DD(False, P3))
                             N2 = STR3D.Count - 1
-                            Define_Strut3D(STR3D(N2), NameChar & CStr(iNm_Str), dy1(iSTR2), dx2(iCNT3), True, True, iWL2B, iWL2B + 3, iSTRUTsection, WLS(iWL2B).N1, WLS(iWL2B + 3).N2, Space, MyN0 + N8, StrutSectionType, True, P3)
+                            WizardDeepEX3D.Define_Strut3D(STR3D(N2), NameChar & CStr(iNm_Str), dy1(iSTR2), dx2(iCNT3), True, True, iWL2B, iWL2B + 3, iSTRUTsection, WLS(iWL2B).N1, WLS(iWL2B + 3).N2, Space, MyN0 + N8, StrutSectionType, True, P3)
                             For I2 = 0 To N8
                                 STR3D(N2).IsActive(I2 + MyN0) = IsActive(I2)
                             Next
@@ -364,7 +364,7 @@ Partial Module MOD_3D_Wizard
                                 iCNT3 = iSTR2
                                 STR3D.Add(New Strut3DD(False, P3))
                                 N2 = STR3D.Count - 1
-                                Define_Strut3D(STR3D(N2), NameChar & CStr(iNm_Str), dy1(iSTR2), dx1(iCNT3), True, True, iWL2B, iWL2B + 1, iSTRUTsection, WLS(iWL2B).N2, WLS(iWL2B + 1).N1, Space, MyN0 + N8, StrutSectionType, True, P3)
+                                WizardDeepEX3D.Define_Strut3D(STR3D(N2), NameChar & CStr(iNm_Str), dy1(iSTR2), dx1(iCNT3), True, True, iWL2B, iWL2B + 1, iSTRUTsection, WLS(iWL2B).N2, WLS(iWL2B + 1).N1, Space, MyN0 + N8, StrutSectionType, True, P3)
                                 For I2 = 0 To N8
                                     STR3D(N2).IsActive(I2 + MyN0) = IsActive(I2)
                                 Next
@@ -385,7 +385,7 @@ Partial Module MOD_3D_Wizard
                             iCNT3 = iSTR2
                             STR3D.Add(New Strut3DD(False, P3))
                             N2 = STR3D.Count - 1
-                            Define_Strut3D(STR3D(N2), NameChar & CStr(iNm_Str), dy2(iSTR2), dx1(iCNT3), True, True, iWL2B + 2, iWL2B + 1, iSTRUTsection, WLS(iWL2B + 2).N1, WLS(iWL2B + 1).N2, Space, MyN0 + N8, StrutSectionType, True, P3)
+                            WizardDeepEX3D.Define_Strut3D(STR3D(N2), NameChar & CStr(iNm_Str), dy2(iSTR2), dx1(iCNT3), True, True, iWL2B + 2, iWL2B + 1, iSTRUTsection, WLS(iWL2B + 2).N1, WLS(iWL2B + 1).N2, Space, MyN0 + N8, StrutSectionType, True, P3)
                             For I2 = 0 To N8
                                 STR3D(N2).IsActive(I2 + MyN0) = IsActive(I2)
                             Next
@@ -406,7 +406,7 @@ Partial Module MOD_3D_Wizard
                             iCNT3 = iSTR2
                             STR3D.Add(New Strut3DD(False, P3))
                             N2 = STR3D.Count - 1
-                            Define_Strut3D(STR3D(N2), NameChar & CStr(iNm_Str), dy2(iSTR2), dx2(iCNT3), True, True, iWL2B + 2, iWL2B + 3, iSTRUTsection, WLS(iWL2B + 2).N2, WLS(iWL2B + 3).N1, Space, MyN0 + N8, StrutSectionType, True, P3)
+                            WizardDeepEX3D.Define_Strut3D(STR3D(N2), NameChar & CStr(iNm_Str), dy2(iSTR2), dx2(iCNT3), True, True, iWL2B + 2, iWL2B + 3, iSTRUTsection, WLS(iWL2B + 2).N2, WLS(iWL2B + 3).N1, Space, MyN0 + N8, StrutSectionType, True, P3)
                             For I2 = 0 To N8
                                 STR3D(N2).IsActive(I2 + MyN0) = IsActive(I2)
                             Next
@@ -434,7 +434,7 @@ Partial Module MOD_3D_Wizard
                             N2 = STR3D.Count - 1
                             ' The same offset is given for both ends, measured from N1 of this
                             ' wale and N2 of the opposite wale.
-                            Define_Strut3D(STR3D(N2), NameChar & CStr(iNm_Str), dy1(iSTR2), dy1(iSTR2), True, True, iWL2B, iWL2B + 2, iSTRUTsection, WLS(iWL2B).N1, WLS(iWL2B + 2).N2, Space, MyN0 + N8, StrutSectionType, True, P3)
+                            WizardDeepEX3D.Define_Strut3D(STR3D(N2), NameChar & CStr(iNm_Str), dy1(iSTR2), dy1(iSTR2), True, True, iWL2B, iWL2B + 2, iSTRUTsection, WLS(iWL2B).N1, WLS(iWL2B + 2).N2, Space, MyN0 + N8, StrutSectionType, True, P3)
                             For I2 = 0 To N8
                                 STR3D(N2).IsActive(I2 + MyN0) = IsActive(I2)
                             Next
@@ -455,7 +455,7 @@ Partial Module MOD_3D_Wizard
                             iNm_Str += 1
                             STR3D.Add(New Strut3DD(False, P3))
                             N2 = STR3D.Count - 1
-                            Define_Strut3D(STR3D(N2), NameChar & CStr(iNm_Str), dx1(iSTR2), dx1(iSTR2), True, True, iWL2B + 1, iWL2B + 3, iSTRUTsection, WLS(iWL2B + 1).N1, WLS(iWL2B + 3).N2, Space, MyN0 + N8, StrutSectionType, True, P3)
+                            WizardDeepEX3D.Define_Strut3D(STR3D(N2), NameChar & CStr(iNm_Str), dx1(iSTR2), dx1(iSTR2), True, True, iWL2B + 1, iWL2B + 3, iSTRUTsection, WLS(iWL2B + 1).N1, WLS(iWL2B + 3).N2, Space, MyN0 + N8, StrutSectionType, True, P3)
                             For I2 = 0 To N8
                                 STR3D(N2).IsActive(I2 + MyN0) = IsActive(I2)
                             Next

@@ -309,7 +309,7 @@ Module MOD_Caver
                                 MxPOStmp = 0.0R
                             End Try
                             Try
-                                DetermineAllowableAxialLoadFromEnvelope(SL, PXPOStmp, PXNEGtmp, MyMomentInStrainCheck, WithStrainLimits:=False)
+                                DetermineAllowableAxialLoadFromEnvelope(SL, PXPOStmp, PXNEGtmp, MyMomentInStrainCheck, False)
                             Catch ex As Exception
                                 PXPOStmp = 0.0R
                                 PXNEGtmp = 0.0R

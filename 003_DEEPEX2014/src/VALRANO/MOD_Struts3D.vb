@@ -158,7 +158,7 @@ Partial Module MOD_Struts3D
         End Sub
 
         Public Sub ResetActivationsFromWaler(ByRef WP As WaleSegment)
-            Array_Copy(WP.IsActive, IsActive)
+            Array_Copy(WP.IsActive, IsActive, -1)
         End Sub
 
         Public Function ReturnWallPerimeterIndex(ByRef WL3 As List(Of WaleSegment), ByRef WP As List(Of WallPerimeter)) As Integer
@@ -261,7 +261,7 @@ Partial Module MOD_Struts3D
                     ' Half of the connection length is passed as the border taken off the net
                     ' length. The existing components are replaced, not merged.
                     Dim borderL As Double = P3.HydraulicStruts(S3(i).SP_Index).Lconnect * 0.5
-                    S3(i).HYDcomponents = S3(i).autoCompleteHydWale(S3(i).Return_NetLengthMinusWalersAndConnectors(P3.NODES, P3.GeneralInfo, , , , P3.WaleSegments, borderL, P3), P3.HydraulicStruts(S3(i).SP_Index))
+                    S3(i).HYDcomponents = S3(i).autoCompleteHydWale(S3(i).Return_NetLengthMinusWalersAndConnectors(P3.NODES, P3.GeneralInfo, 0, 0, True, P3.WaleSegments, borderL, P3), P3.HydraulicStruts(S3(i).SP_Index))
                 End If
             Next
 

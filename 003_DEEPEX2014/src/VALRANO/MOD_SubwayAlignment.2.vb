@@ -316,16 +316,17 @@ Partial Module MOD_SubwayAlignment
             GenerateFullPathPointListWithElevations = New List(Of Node3D)
             Dim StationPOS As New List(Of Double)
             GenerateFullPathPointListWithElevations = GenereratePathPointList()
+            Dim PL As List(Of Node3D) = GenerateFullPathPointListWithElevations
             If GenerateFullPathPointListWithElevations.Count = 0 Then Return Nothing
             'FIRST PUT STRAIGHT STATION POINTS'
             StationPOS.Add(0)
             For i = 1 To GenerateFullPathPointListWithElevations.Count - 1
-                StationPOS.Add(StationPOS(i - 1) + Node_DistancePlan(GenerateFullPathPointListWithElevations(i - 1), GenerateFullPathPointListWithElevations(i)))
+                StationPOS.Add(StationPOS(i - 1) + Node_DistancePlan(PL(i - 1), PL(i)))
             Next
             'SET ELEVATIONS AT 3D DRAWING VERSION'
             For i = 0 To StationPOS.Count - 1
-                GenerateFullPathPointListWithElevations(i) = New Node3D With {.X = GenerateFullPathPointListWithElevations(i).X,
-                    .Y = GenerateFullPathPointListWithElevations(i).Y, .Z = GetElevationAtStationX(StationPOS(i))
+                PL(i) = New Node3D With {.X = PL(i).X,
+                    .Y = PL(i).Y, .Z = GetElevationAtStationX(StationPOS(i))
                     }
             Next
 
@@ -337,8 +338,8 @@ Partial Module MOD_SubwayAlignment
                     Next
                 Next
                 For i = 0 To StationPOS.Count - 1
-                    GenerateFullPathPointListWithElevations(i) = New Node3D With {.X = GenerateFullPathPointListWithElevations(i).X,
-                    .Y = GenerateFullPathPointListWithElevations(i).Y, .Z = GetElevationAtStationX(StationPOS(i))
+                    PL(i) = New Node3D With {.X = PL(i).X,
+                    .Y = PL(i).Y, .Z = GetElevationAtStationX(StationPOS(i))
                     }
                 Next
             End If
@@ -354,8 +355,8 @@ Partial Module MOD_SubwayAlignment
             ' elevations come from GetElevationAtStationX rather than from
             ' Find_NodeBetweenNodes3D.
             For i = 0 To StationPOS.Count - 1
-                GenerateFullPathPointListWithElevations(i) = New Node3D With {.X = GenerateFullPathPointListWithElevations(i).X,
-                    .Y = GenerateFullPathPointListWithElevations(i).Y, .Z = GetElevationAtStationX(StationPOS(i))
+                PL(i) = New Node3D With {.X = PL(i).X,
+                    .Y = PL(i).Y, .Z = GetElevationAtStationX(StationPOS(i))
                     }
             Next
 
@@ -372,16 +373,17 @@ Partial Module MOD_SubwayAlignment
             GenerateFullPathPointListWithElevations = New List(Of Node3D)
             Dim StationPOS As New List(Of Double)
             GenerateFullPathPointListWithElevations = GenereratePathPointList()
+            Dim PL As List(Of Node3D) = GenerateFullPathPointListWithElevations
             If GenerateFullPathPointListWithElevations.Count = 0 Then Return Nothing
             'FIRST PUT STRAIGHT STATION POINTS'
             StationPOS.Add(0)
             For i = 1 To GenerateFullPathPointListWithElevations.Count - 1
-                StationPOS.Add(StationPOS(i - 1) + Node_DistancePlan(GenerateFullPathPointListWithElevations(i - 1), GenerateFullPathPointListWithElevations(i)))
+                StationPOS.Add(StationPOS(i - 1) + Node_DistancePlan(PL(i - 1), PL(i)))
             Next
             'SET ELEVATIONS AT 3D DRAWING VERSION'
             For i = 0 To StationPOS.Count - 1
-                GenerateFullPathPointListWithElevations(i) = New Node3D With {.X = GenerateFullPathPointListWithElevations(i).X,
-                    .Y = GenerateFullPathPointListWithElevations(i).Y, .Z = GetElevationAtStationX(StationPOS(i))
+                PL(i) = New Node3D With {.X = PL(i).X,
+                    .Y = PL(i).Y, .Z = GetElevationAtStationX(StationPOS(i))
                     }
             Next
 
@@ -425,8 +427,8 @@ Partial Module MOD_SubwayAlignment
                     Next
                 Next
                 For i = 0 To StationPOS.Count - 1
-                    GenerateFullPathPointListWithElevations(i) = New Node3D With {.X = GenerateFullPathPointListWithElevations(i).X,
-                    .Y = GenerateFullPathPointListWithElevations(i).Y, .Z = GetElevationAtStationX(StationPOS(i))
+                    PL(i) = New Node3D With {.X = PL(i).X,
+                    .Y = PL(i).Y, .Z = GetElevationAtStationX(StationPOS(i))
                     }
                 Next
             End If
@@ -438,8 +440,8 @@ Partial Module MOD_SubwayAlignment
                 End If
             Next
             For i = 0 To StationPOS.Count - 1
-                GenerateFullPathPointListWithElevations(i) = New Node3D With {.X = GenerateFullPathPointListWithElevations(i).X,
-                    .Y = GenerateFullPathPointListWithElevations(i).Y, .Z = GetElevationAtStationX(StationPOS(i))
+                PL(i) = New Node3D With {.X = PL(i).X,
+                    .Y = PL(i).Y, .Z = GetElevationAtStationX(StationPOS(i))
                     }
             Next
 

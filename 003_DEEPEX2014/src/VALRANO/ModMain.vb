@@ -290,10 +290,10 @@ LN1:
                             ' Surcharges are split the same way: Qz with icon 23 off the wall, and
                             ' Qx with icon 25 on it.
                             If DS(k).Surcharges(i).IsOnWall = False Then
-                                AA = i & ": Qz= " & Math.Round(DS(k).Surcharges(i).Qz(), 2)
+                                AA = i & ": Qz= " & Math.Round(DS(k).Surcharges(i).Qz(0, 0), 2)
                                 ST = 23
                             Else
-                                AA = i & ": Qx= " & Math.Round(DS(k).Surcharges(i).Qx(), 2)
+                                AA = i & ": Qx= " & Math.Round(DS(k).Surcharges(i).Qx(0, 0), 2)
                                 ST = 25
                             End If
 
