@@ -299,7 +299,7 @@ Partial Public Class DeepMainElegant
         ' This handler clamps against the parent's Nstages, while the time-history handler clamps
         ' against the current section's.
         Dim CurStage As Integer = Math.Max(0, Math.Min(Project3D.DesignSections(nDesignSection).StageCur, Project3D.DesignSections(myParent).Nstages))
-        Project3D.DesignSections(myParent).Stages(CurStage).EQanalysisType = EQanalysisType.Pseudostatic '  Quasi-static based pesudostatic 
+        Project3D.DesignSections(myParent).Stages(CurStage).EQanalysisType = MOD_StageClass.Stage.EQ_analysis_Pseuodostatic '  Quasi-static based pesudostatic 
         Project3D.DesignSections(myParent).Stages(CurStage).AnalysisType = DsAnalysisType.FEM_Pseudostatic
         BTN_FEM_Seismic_Mode.Text = "FEM Seismic method: Pseudostatic"
         ' Time-history options do not apply to the pseudostatic method.
@@ -309,7 +309,7 @@ Partial Public Class DeepMainElegant
     Private Sub BTN_FEM_SEISMIC_TIMEHISTORY_Click(sender As Object, e As EventArgs) Handles BTN_FEM_SEISMIC_TIMEHISTORY.Click
         Dim CurStage As Integer = Math.Max(0, Math.Min(Project3D.DesignSections(nDesignSection).StageCur, Project3D.DesignSections(nDesignSection).Nstages))
         Dim myParent As Integer = GetMyDSparent(Project3D.DesignSections, nDesignSection)
-        Project3D.DesignSections(myParent).Stages(CurStage).EQanalysisType = EQanalysisType.TimeHistory ' Time history 
+        Project3D.DesignSections(myParent).Stages(CurStage).EQanalysisType = MOD_StageClass.Stage.EQ_analysis_TimeHistory ' Time history 
         BTN_FEM_Seismic_Mode.Text = "FEM Seismic method: Time History"
         BTN_FEM_THoptions.Enabled = True
         If Project3D.DesignSections(myParent).Stages(CurStage).AnalysisType <> DsAnalysisType.FEM_Full_Time_Dependent Then

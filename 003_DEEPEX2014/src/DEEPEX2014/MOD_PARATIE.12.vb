@@ -435,7 +435,7 @@ Partial Module MOD_PARATIE
                         End If
                         UnitStringWallE = CStr(Math.Round(MyW.Econc, 3)) & UnitStressE
                         UnitStringWallI = CStr(Math.Round(MyW.Diaphragm(0).Ixx, 3)) & UnitI
-                        EWALLMEMBERS = (MyW.Econc) * MyW.Diaphragm(0).Ixx * ConvI
+                        ewallMenbers = (MyW.Econc) * MyW.Diaphragm(0).Ixx * ConvI
                     Else
                         'plain concrete pile
                         If Not OptionIgnoreParatieCommentsB Then

@@ -176,7 +176,7 @@ Partial Module MOD_Walls
             ' Default mode derives the terms from the wall type, ratio mode uses the wall's
             ' percentages, and user-defined mode takes the stored plate.
             Select Case w.FEM3DMODE
-                Case FEM3Dmode.DEFAULT_FEM3D_MODE
+                Case MOD_Walls.Wall.FEM3DMODE_AUTO
 
                     Select Case w.WallType
                         Case Muro_Method.MURO_SOLDIER
@@ -300,7 +300,7 @@ Partial Module MOD_Walls
                     P3d.G23 = G13(B, P3d.v, P3d.A23, P3d.d)
 
 
-                Case FEM3Dmode.RATIO_MODE
+                Case MOD_Walls.Wall.FEM3DMODE_PERCENTAGE
                     ' The RATIO values are percentages: 50 gives half of I1.
                     P3d.I2 = P3d.I1 * w.FEM3D_RATIOI2 / 100.0
                     P3d.I12 = P3d.I1 * w.FEM3D_RATIOI12 / 100.0
@@ -314,7 +314,7 @@ Partial Module MOD_Walls
                     P3d.G13 = G13(B, P3d.v, P3d.A13, P3d.d)
                     P3d.G23 = G13(B, P3d.v, P3d.A23, P3d.d)
 
-                Case FEM3Dmode.USER_DEFINED_PLATE
+                Case MOD_Walls.Wall.FEM3DMODE_USER
                     ' Replaces everything computed above, including d and gamma, with a copy of
                     ' the wall's user plate. Later edits to the result do not touch w.USERPLATE.
                     P3d = w.USERPLATE.Clone
