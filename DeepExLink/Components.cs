@@ -133,6 +133,21 @@ namespace DeepExLink
     }
 
     /// <summary>
+    /// The connector at an end of a hydraulic strut: its plate (type, width B, depth D, thickness
+    /// tP) and the number of plates on the strut and on the wall side.
+    /// </summary>
+    public class StrutConnector : DeepExEntity
+    {
+        public string Id { get; set; }
+        public int Type { get; set; }
+        public double B { get; set; }
+        public double D { get; set; }
+        public double tP { get; set; }
+        public int PlateCountStrut { get; set; }
+        public int PlateCountWall { get; set; }
+    }
+
+    /// <summary>
     /// The beams and connectors of a hydraulic strut or wale: main, inner, outer and transition
     /// beams, and the connectors at the ends.
     /// </summary>
@@ -142,10 +157,10 @@ namespace DeepExLink
         public BeamSectionDx BeamInner { get; set; }
         public BeamSectionDx BeamOuter { get; set; }
         public BeamSectionDx BeamTransition { get; set; }
-        public BeamSectionDx ConnectorStart { get; set; }
-        public BeamSectionDx ConnectorEnd { get; set; }
+        public StrutConnector ConnectorStart { get; set; }
+        public StrutConnector ConnectorEnd { get; set; }
 
-        /// <summary>0 main, 1 inner, 2 outer, 3 transition, 4 start connector, 5 end connector.</summary>
+        /// <summary>0 main, 1 inner, 2 outer, 3 transition.</summary>
         public BeamSectionDx GetBeamSectionByType(int type)
         {
             switch (type)
@@ -154,8 +169,6 @@ namespace DeepExLink
                 case 1: return BeamInner;
                 case 2: return BeamOuter;
                 case 3: return BeamTransition;
-                case 4: return ConnectorStart;
-                case 5: return ConnectorEnd;
                 default: return null;
             }
         }
@@ -167,8 +180,10 @@ namespace DeepExLink
         public double GetMaxWidth(bool rotated)
         {
             double w = 0;
-            foreach (BeamSectionDx b in new[] { BeamMain, BeamInner, BeamOuter, BeamTransition, ConnectorStart, ConnectorEnd })
+            foreach (BeamSectionDx b in new[] { BeamMain, BeamInner, BeamOuter, BeamTransition })
                 if (b != null) w = System.Math.Max(w, rotated ? b.H : b.Bf);
+            foreach (StrutConnector c in new[] { ConnectorStart, ConnectorEnd })
+                if (c != null) w = System.Math.Max(w, rotated ? c.D : c.B);
             return w;
         }
     }

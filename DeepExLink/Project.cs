@@ -157,12 +157,12 @@ namespace DeepExLink
             return p == null ? null : p.WallSegments[p.GetWallPerimeterIndexByTag(segmentTag)];
         }
 
-        /// <summary>Removes the segment of that tag from its perimeter; returns how many were removed.</summary>
-        public int RemoveSegmentByTag(string segmentTag)
+        /// <summary>Removes the segment of that tag from its perimeter; returns it (Nothing when none was there).</summary>
+        public WallSegmentDx RemoveSegmentByTag(string segmentTag)
         {
-            int n = 0;
-            foreach (WallPerimeterDx p in WallPerimeterList) n += p.WallSegments.RemoveAll(s => s.Tag == segmentTag);
-            return n;
+            WallSegmentDx seg = FindSegmentByTag(segmentTag);
+            foreach (WallPerimeterDx p in WallPerimeterList) p.WallSegments.RemoveAll(s => s.Tag == segmentTag);
+            return seg;
         }
 
         public WaleSegmentDx GetWaleSegmentByTag(string tag) { return WalesList.FirstOrDefault(w => w.Tag == tag); }

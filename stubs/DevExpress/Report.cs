@@ -39,8 +39,11 @@ namespace DevExpress.XtraReports.UI
         public PageList Pages { get; } = new PageList();
 
         /// <summary>Lays the bands out into pages, replacing pages built before.</summary>
+        public event System.Drawing.Printing.PrintEventHandler BeforePrint;
+
         public void CreateDocument()
         {
+            BeforePrint?.Invoke(this, new System.Drawing.Printing.PrintEventArgs());
             Pages.Clear();
             Pages.AddRange(new Layout(this).Run());
         }

@@ -744,13 +744,13 @@ Partial Public Class DeepMainElegant
         TOG_GRAV_HIGH_FS_ROT.Pressed = S.GRAV_BEARING_NREACT_AT_CENTER_LARGE_FS_ROT
 
         Select Case S.Bearing_Capacity_Equation
-            Case Terzaghi.Enums.BearingCapacityEquation.Vesic
+            Case MOD_Stages.LEMmethods.Ng_Vesic_1973
                 TOG_BC_Vesic_1973.Pressed = True
-            Case Terzaghi.Enums.BearingCapacityEquation.Meyerhoff
+            Case MOD_Stages.LEMmethods.Ng_Meyerhof_1963
                 TOG_BC_Meyerhoff_1963.Pressed = True
-            Case Terzaghi.Enums.BearingCapacityEquation.Hansen
+            Case MOD_Stages.LEMmethods.Ng_Hansen_1970
                 TOG_BC_HANSEN_1970.Pressed = True
-            Case Terzaghi.Enums.BearingCapacityEquation.EC7
+            Case MOD_Stages.LEMmethods.Ng_EC7_1996
                 TOG_BC_EC7.Pressed = True
         End Select
 

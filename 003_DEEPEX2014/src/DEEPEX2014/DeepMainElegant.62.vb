@@ -285,6 +285,8 @@ Partial Public Class DeepMainElegant
         End If
         Call3DbuildingViewer()
         Dim basement As Boolean
+        ' The viewer writes the buildings into the folder that ImportExtrudedStructures reads.
+        Dim Opath As String = GetDeepEXDocumentsFolder() + "\" + TemporaryFilesDirectory + "3Dtemp\"
 
         wait(30) 'wait for 3D viewer to start
 

@@ -24,7 +24,7 @@ Public Class FEspringDashpot
     Public Sub recordExcitation(ByRef ExcIdi As Integer, ByRef outputfile As System.IO.StreamWriter, ByRef ax As Double, ByRef ay As Double)
         ' The series id follows the TimeHistoryMultipliers entries. The load is ax times Kx, e.g.
         ' 0.5 × 2000 = 1000.
-        outputfile.WriteLine("pointloadDynamic " & node.id & " " & TimeHistoryMultipliers.Count + ExcIdi & " " & ax * Kx & " " & ay * Ky)
+        outputfile.WriteLine("pointloadDynamic " & node.id & " " & MOD_3D_Project.Project3D.TimeHistoryMultipliers.Count + ExcIdi & " " & ax * Kx & " " & ay * Ky)
     End Sub
 
     Public Sub import(ByRef stg As Integer, ByRef sr As System.IO.StreamReader)

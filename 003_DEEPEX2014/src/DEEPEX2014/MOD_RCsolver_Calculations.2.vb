@@ -212,14 +212,14 @@ Partial Module MOD_RCsolver_Calculations
                 Select Case MyCode.GeneralType
 
 
-                    Case ConcreteCodeType.GCACI
+                    Case MOD_ConcreteCode.ConcreteCode.GENERALTYPE_ACI
 
                         As_temp_min = ACI_BeamMinReinforcement(Selected_As, As_calc, MyCE.Sections(Section_index).Fc, MyCE.Sections(Section_index).Fy, MyCE.Sections(Section_index), MyXML, Code_Unlimited, MyCode, MyI)
                         If As_temp_min < As_calc Then
                             As_calc = As_temp_min
                         End If
 
-                    Case ConcreteCodeType.GCEC2
+                    Case MOD_ConcreteCode.ConcreteCode.GENERALTYPE_EC2
 
                         As_max = EC2_Return_As_max(MyCE.Sections(Section_index), TempS, MyI, MyXML, Code_Unlimited)
 
@@ -242,7 +242,7 @@ Partial Module MOD_RCsolver_Calculations
 
                         End If
 
-                    Case ConcreteCodeType.GCAS3600
+                    Case MOD_ConcreteCode.ConcreteCode.GENERALTYPE_AS3600_2018
 
                         As_temp_min = AS3600_2018_Return_As_min(MyCE.Sections(Section_index), TempS, MyI, MyXML, Code_Unlimited)
 
@@ -290,7 +290,7 @@ Partial Module MOD_RCsolver_Calculations
                 Select Case MyCode.GeneralType
 
 
-                    Case ConcreteCodeType.GCACI
+                    Case MOD_ConcreteCode.ConcreteCode.GENERALTYPE_ACI
 
 
                         As_temp_min = ACI_BeamMinReinforcement(Selected_As, As_calc, MyCE.Sections(Section_index).Fc, MyCE.Sections(Section_index).Fy, MyCE.Sections(Section_index), MyXML, Code_Unlimited, MyCode, MyI)
@@ -309,7 +309,7 @@ Partial Module MOD_RCsolver_Calculations
                         As_req = Math.Round(As_req, 3)
 
 
-                    Case ConcreteCodeType.GCAS3600
+                    Case MOD_ConcreteCode.ConcreteCode.GENERALTYPE_AS3600_2018
 
                         As_temp_min = AS3600_2018_Return_As_min(MyCE.Sections(Section_index), TempS, MyI, MyXML, Code_Unlimited)
 

@@ -349,7 +349,7 @@ Partial Module MOD_RT_WALL
                                             MyXtitle = "Axial " & MyXtitle
                                         End If
                                     End If
-                                    If DrawMyResults(35) And DS.ShapeType = ShapeType.Circular Then
+                                    If DrawMyResults(35) And DS.ShapeType = 2 Then
                                         If LangNumber = 1 Then
                                             MyXtitle = "Azione radiale " & MyXtitle
                                         Else
@@ -370,7 +370,7 @@ Partial Module MOD_RT_WALL
                                     ' envelope below can widen it again.
                                     maxX = DS.Staging(M).Wres.RES.Pmax / DS.Staging(M).Wres.S
                                     MINx = DS.Staging(M).Wres.RES.Pmin / DS.Staging(M).Wres.S
-                                    If DrawMyResults(35) And DS.ShapeType = ShapeType.Circular Then
+                                    If DrawMyResults(35) And DS.ShapeType = 2 Then
                                         maxX = Math.Max(DS.Staging(M).Wres.RES.HoopMaxALL, maxX)
                                         MINx = Math.Min(DS.Staging(M).Wres.RES.HoopMinAll, MINx)
                                     End If

@@ -861,7 +861,7 @@ Public Module MOD_TimberDesign
                 If Dsection > 12.0 Then 'MEMBER SIZE FACTOR IS ONLY DEPENDENT ON WIDE DIMENSION
                     ' Example: d = 16 gives (12 / 16)^(1/9), about 0.969.
                     Cf = (12.0 / Dsection) ^ (1 / 9) 'all grades, regardless of bending loading same formula
-                    MyXML.Add_TwoParameterFractionExtended("C", "fb", "12 inches", , "1/9", "d", "inches", "1/9", CStr(Math.Round(Cf, 3)), " d greater than 12 inches")
+                    MyXML.Add_TwoParameterFractionExtended("C", "fb", "12 inches", "", "1/9", "d", "inches", "1/9", CStr(Math.Round(Cf, 3)), " d greater than 12 inches")
                 Else
                     MyXML.Add_SimpleEqual("C", "fb", "1", "  12 inches or smaller")
                 End If

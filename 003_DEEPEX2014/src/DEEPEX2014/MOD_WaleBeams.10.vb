@@ -466,7 +466,7 @@ errg:
         Public Function DetermineAutoWidthForBoxWaler(ByRef DS As DesignSection, ByRef MyN As Integer, ByRef SP As Support) As Double
             Dim W As Double = Me.B
             ' Only box excavations derive the width. Other shapes return the stored B.
-            If DS.ShapeType <> ExcavationType.BOX Then Return W
+            If DS.ShapeType <> 1 Then Return W
             Dim Wall1_B As Double
             Dim Wall2_B As Double
             ' A DR_Side of 0 or less measures to the right boundary, and a positive one measures
@@ -597,7 +597,7 @@ errg:
             ' Outputs start from the stored L, B and R, and each Type overrides only some of them.
             Select Case Me.Type
                 Case 0
-                    If DS.ShapeType = ExcavationType.BOX Then
+                    If DS.ShapeType = 1 Then
                         MyL = DS.ExcavationLength
                         MyB = Me.DetermineAutoWidthForBoxWaler(DS, MyN, SP)
                     End If

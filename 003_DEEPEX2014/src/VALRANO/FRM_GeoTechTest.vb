@@ -29,14 +29,14 @@ Public Class FRM_GeoTechTest
         CBX_SOIL_TYPES.Items.Add("All soil types")
         ' Starts at 1 because combo entry 0 is "All soil types", so combo index k matches Soils(k)
         ' and is stored directly as SoilIndex.
-        For k = 1 To Soils.Count - 1
-            CBX_SOIL_TYPES.Items.Add(Soils(k).Name)
+        For k = 1 To MOD_3D_Project.Project3D.Soils.Count - 1
+            CBX_SOIL_TYPES.Items.Add(MOD_3D_Project.Project3D.Soils(k).Name)
         Next
         CBX_SOIL_TYPES.SelectedIndex = 0
         CBX_Boring.Items.Add("All borings")
         ' Same offset as the soil list: combo index k matches Borings(k).
-        For k = 1 To Borings.Count - 1
-            CBX_Boring.Items.Add(Borings(k).Name)
+        For k = 1 To MOD_3D_Project.Project3D.Borings.Count - 1
+            CBX_Boring.Items.Add(MOD_3D_Project.Project3D.Borings(k).Name)
         Next
 
         CBX_Boring.SelectedIndex = 0
