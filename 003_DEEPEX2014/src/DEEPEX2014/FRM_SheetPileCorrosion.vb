@@ -165,10 +165,10 @@ Public Class FRM_SheetPileCorrosion
     Private Sub CBX_AnalysisType_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CBX_AnalysisType.SelectedIndexChanged
         ' Any other index leaves both groups as they are.
         Select Case CBX_AnalysisType.SelectedIndex
-            Case SHEET.TStrain_Analysisbased
+            Case 0 ' defined corrosion rates
                 Me.GRB_3A.Visible = True
                 Me.GRB_3B.Visible = False
-            Case SHEET.T_Analysis_specified
+            Case 1 ' defined thickness losses
                 Me.GRB_3A.Visible = False
                 Me.GRB_3B.Visible = True
         End Select

@@ -468,13 +468,13 @@ NextI:
         Select Case CBX_BEAM_TYPE.SelectedIndex
             Case 0
                 W1.IsChannel = False
-                W1.BM.Type = ShapeType.STEEL_W
+                W1.BM.Type = MOD_WallTypeClass.SteelBeamType_Profile
             Case 1
                 W1.IsChannel = True
-                W1.BM.Type = ShapeType.STEEL_C
+                W1.BM.Type = MOD_WallTypeClass.SteelBeamType_Channel
             Case 2
                 W1.IsChannel = False
-                W1.BM.Type = ShapeType.STEEL_H
+                W1.BM.Type = MOD_WallTypeClass.SteelBeamType_HSS
         End Select
 
         W1.IsCapBeam = CHK_CapBeam.Checked

@@ -58,7 +58,7 @@ Partial Module MOD_BIM_JSON_Export
                 ' entry that matches both the material type and the index wins.
                 For k As Integer = 0 To MaterialAssociations.Count - 1
                     Dim materialInfo As MaterialAssociationInfo = MaterialAssociations(k)
-                    If materialInfo.Material.Type = MaterialType.Steel AndAlso materialInfo.Material.Index = steelIndex Then
+                    If materialInfo.Material.Type = 0 AndAlso materialInfo.Material.Index = steelIndex Then ' steel
                         steelMaterialId = materialInfo.MaterialId
                         Exit For
                     End If
@@ -105,7 +105,7 @@ Partial Module MOD_BIM_JSON_Export
                 Dim concreteMaterialId As Integer = -1
                 For k As Integer = 0 To MaterialAssociations.Count - 1
                     Dim materialInfo As MaterialAssociationInfo = MaterialAssociations(k)
-                    If materialInfo.Material.Type = MaterialType.Concrete AndAlso materialInfo.Material.Index = concreteIndex Then
+                    If materialInfo.Material.Type = 1 AndAlso materialInfo.Material.Index = concreteIndex Then ' concrete
                         concreteMaterialId = materialInfo.MaterialId
                         Exit For
                     End If
@@ -145,7 +145,7 @@ Partial Module MOD_BIM_JSON_Export
                 Dim timberMaterialId As Integer = -1
                 For k As Integer = 0 To MaterialAssociations.Count - 1
                     Dim materialInfo As MaterialAssociationInfo = MaterialAssociations(k)
-                    If materialInfo.Material.Type = MaterialType.Timber AndAlso materialInfo.Material.Index = timberIndex Then
+                    If materialInfo.Material.Type = 4 AndAlso materialInfo.Material.Index = timberIndex Then ' timber
                         timberMaterialId = materialInfo.MaterialId
                         Exit For
                     End If

@@ -373,10 +373,10 @@ Partial Module MOD_DeepCalculator
 
         Select Case SL.AppliedWall
 
-            Case WallIndex.BOTH_WALLS
+            Case 0 ' both walls
                 Return True
 
-            Case WallIndex.FIRST_WALL
+            Case 1 ' first wall only
 
                 ' Windex 0 is the first wall and Windex 1 is the second wall.
                 If Windex = 0 Then
@@ -390,7 +390,7 @@ Partial Module MOD_DeepCalculator
                 End If
 
 
-            Case WallIndex.SECOND_WALL
+            Case 2 ' second wall only
 
                 If Windex = 1 Then
 

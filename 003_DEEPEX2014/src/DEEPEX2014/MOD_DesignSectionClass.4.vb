@@ -759,6 +759,52 @@ Partial Module MOD_DesignSectionClass
             End If
         End Sub
 
+        ''' <summary>
+        ''' After wall Windex has moved from OldX to MyW.X, the supports, wall elements and loads
+        ''' that belong to it follow by the same shift (unless KeepItemsInPlace), and the loads on
+        ''' the wall face are placed on it again. With IncludeLoads False only supports and wall
+        ''' elements follow.
+        ''' </summary>
+        Public Sub ExamineWallItems(ByRef MyW As MOD_WallTemplate.WallInstance, ByVal Windex As Integer, ByVal OldX As Double, ByVal KeepItemsInPlace As Boolean, ByVal IncludeLoads As Boolean, ByRef P3 As Project3D_Deep, ByVal DSindex As Integer)
+            Dim DX As Double = MyW.X - OldX
+            If DX <> 0 And Not KeepItemsInPlace Then
+                For Each Sp As MOD_Supports.Support In Supports
+                    If Sp.WallIndex = Windex Then Sp.X += DX
+                Next
+                For Each WE As MOD_WallElements.WallElement In WallElements
+                    If WE.WallIndex = Windex Then WE.Move(DX, 0)
+                Next
+                If IncludeLoads Then
+                    For Each L As MOD_LineLoads.LineLoad In LineLoads
+                        If L.WallIndex = Windex Then L.X += DX
+                    Next
+                    For Each M As MOD_PARATIE.MomentLoad In MomentLoads
+                        If M.WallIndex = Windex Then M.X += DX
+                    Next
+                    For Each Su As MOD_StripSurcharges.Surcharge In Surcharges
+                        If Su.WallIndex = Windex And Not Su.IsOnWall Then Su.Move(DX, 0)
+                    Next
+                End If
+            End If
+            If IncludeLoads Then
+                For Each Su As MOD_StripSurcharges.Surcharge In Surcharges
+                    If Su.WallIndex = Windex Then ExamineWallSurchargeLocations(Su, P3)
+                Next
+            End If
+        End Sub
+
+        ''' <summary>
+        ''' Copies the slope case's tieback shear factor into the first slope search. With
+        ''' IndexIsCode the index is the soil code and the case is the search's SoilCode_Case;
+        ''' otherwise the index is the case of the search's SoilCode_Index.
+        ''' </summary>
+        Public Sub SlopeApplySlopeCaseTiebackShearFactors(ByVal Index As Integer, ByVal IndexIsCode As Boolean)
+            Dim iCode As Integer = If(IndexIsCode, Index, SlopeSR(0).SoilCode_Index)
+            Dim iCase As Integer = If(IndexIsCode, SlopeSR(0).SoilCode_Case, Index)
+            SlopeSR(0).UseFactorForTiebackShear = SoilCodes(iCode).S(iCase).UseSlopeFactorForTiebackShear
+            SlopeSR(0).FactorTiebackShear = SoilCodes(iCode).S(iCase).SlopeFactorForTiebackShear
+        End Sub
+
 
     End Class
 

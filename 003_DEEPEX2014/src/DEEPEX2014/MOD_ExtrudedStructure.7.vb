@@ -189,7 +189,7 @@ Partial Module MOD_ExtrudedStructure
                 DefaultWidth = 1.5
             End If
             Foot.Name = Name
-            Foot.Shape = ShapeType.Strip
+            Foot.Shape = 0 ' rectangular (strip) footing
             ' Example: width 3 gives Dx=0.5 and T=2.0. Width 1.5 gives Dx=0.25 and T=1.0.
             Foot.Dx = DefaultWidth / 6.0
             Foot.Dy = Foot.Dx

@@ -557,6 +557,83 @@ Partial Public Class SiteImage
             End If
         End If
     End Sub
+    ''' <summary>
+    ''' Key plan of a report page: the key image drawn at MyScale from Xo, Yo, every inclinometer
+    ''' marked on it and the one at iIncl marked larger (with its polar vectors if OptShowPolar).
+    ''' </summary>
+    Public Sub DrawMyKeyImage(ByRef g As System.Drawing.Graphics, ByRef MyS As Saite, ByRef MyScale As Double, ByRef OptBlack As Boolean, ByRef Xo As Integer, ByRef Yo As Integer, ByRef OptDrawImg As Boolean, ByRef iIncl As Integer, ByRef OptShowPolar As Boolean, ByRef MyPrefs As Prefs)
+        If Me.ImageIsDXF Then Exit Sub
+        If ImageTemp Is Nothing And Me.ImageRelPath <> "" Then ImageTemp = Bitmap.FromFile(MyPrefs.DataPath & MyS.Id & "\_IMAGES\" & Me.ImageRelPath)
+        If OptDrawImg And ImageTemp IsNot Nothing Then g.DrawImage(ImageTemp, Xo, Yo, CInt(ImageTemp.Width * MyScale), CInt(ImageTemp.Height * MyScale))
+        If MyS.Inclinometers Is Nothing Then Exit Sub
+        ' The image is drawn at MyScale of its pixels, so site units take Scale * MyScale pixels.
+        Dim Xp As Integer = Xo, Yp As Integer = Yo
+        Dim mysc As Double = MyScale
+        If Not Me.UsePixelScale Then
+            If Me.Scale = 0 Then Exit Sub
+            Xp = Xo + Me.Xp * MyScale
+            Yp = Yo + Me.Yp * MyScale
+            mysc = Me.Scale * MyScale
+        End If
+        For i As Integer = 0 To MyS.Inclinometers.Count - 1
+            Dim myin = MyS.Inclinometers(i)
+            myin.DrawInclinometerPlan(g, Xp, Yp, Me.Xref, Me.Yref, mysc, Me.XaxisAngle, OptBlack, If(i = iIncl, 2 * MarkerSize, MarkerSize), Me.UsePixelScale, myin.X_PixelPlan, myin.Y_PixelPlan)
+            If i = iIncl And OptShowPolar Then myin.DrawInclinometerPolar(g, Xp, Yp, Me.Xref, Me.Yref, mysc, Me.XaxisAngle, OptBlack, myin.MyZones(0), mysc * ScaleResultRatio, Me.UsePixelScale, myin.X_PixelPlan, myin.Y_PixelPlan)
+        Next
+    End Sub
+    ''' <summary>
+    ''' Map version of DrawMyPlanImage: the map control GMP is the background and places every
+    ''' item by latitude/longitude; MyG is the site window of the map for the survey points.
+    ''' </summary>
+    Public Shared Sub DrawMyPlanImageGMP(ByRef g As System.Drawing.Graphics, ByRef MyS As Saite, ByRef MyScale As Double, ByRef OptBlack As Boolean, ByRef Xo As Integer, ByRef Yo As Integer, ByRef OptDrawImg As Boolean, ByRef GMP As GMapControl, ByRef OptShowTextMode As Integer, ByRef OptShowPolar As Boolean, OptShowTilts As Boolean, ByRef MyG As GraphSetting, ByRef ViewFltrs As SensorFilterOptions)
+        DrawMyPlanImageWithTimeLimitGMAP(g, MyS, MyScale, OptBlack, Xo, Yo, OptDrawImg, Date.FromOADate(80000.0#), False, 0, GMP, If(OptShowPolar, 0, -1), OptShowTextMode, OptShowTilts, MyG, ViewFltrs, -1)
+    End Sub
+    ''' <summary>
+    ''' Map version of DrawMyPlanImageWithTimeLimit. A DisplacementCode of 0 or more draws the
+    ''' inclinometer displacements up to TimeLimit, and a TopoDisplacementCode of 0 or more the
+    ''' survey point displacements at TimeLimit.
+    ''' </summary>
+    Public Shared Sub DrawMyPlanImageWithTimeLimitGMAP(ByRef g As System.Drawing.Graphics, ByRef MyS As Saite, ByRef MyScale As Double, ByRef OptBlack As Boolean, ByRef Xo As Integer, ByRef Yo As Integer, ByRef OptDrawImg As Boolean, ByRef TimeLimit As Date, ByRef OptShowSelected As Boolean, ByRef iIncl As Integer, ByRef GMP As GMapControl, ByRef DisplacementCode As Integer, ByRef OptShowTextMode As Integer, OptShowTilts As Boolean, ByRef MyG As GraphSetting, ByRef ViewFltrs As SensorFilterOptions, ByRef TopoDisplacementCode As Integer)
+        Dim MarkSize As Integer = Type_RotB_Min
+        Dim Ratio As Double = 1
+        If MyS.MySitePlan IsNot Nothing Then MarkSize = MyS.MySitePlan.MarkerSize : Ratio = MyS.MySitePlan.ScaleResultRatio
+        Dim mcr As Double = MyScale * Ratio
+        Dim Zero As Double = 0
+        Dim NoPixels As Boolean = False
+        If ViewFltrs Is Nothing OrElse ViewFltrs.Opts.ShowTopoPoints Then
+            If MyS.TopoMonitoringGroups IsNot Nothing Then
+                If TopoDisplacementCode >= 0 Then
+                    Dim unitmult As Double = 12
+                    If MyS.GeneralInfo.UnitSystem > 1 Then unitmult = 1000
+                    MOD_TopoMonitoringDrawing.TopoMonitoringDrawing.DrawTopoMonitoringPlanWithDisplacementAtDate(g, MyG, Xo, Yo, MyS.GeneralInfo, 4, mcr, TimeLimit, unitmult, True, MyS.TopoMonitoringGroups, If(ViewFltrs Is Nothing, Nothing, ViewFltrs.Opts))
+                Else
+                    MOD_TopoMonitoringDrawing.TopoMonitoringDrawing.DrawTopoMonitoringPlanWithoutGeneratePaths(g, MyG, Xo, Yo, MyS.GeneralInfo, MyS.TopoMonitoringGroups, If(ViewFltrs Is Nothing, Nothing, ViewFltrs.Opts))
+                End If
+            End If
+        End If
+        If (ViewFltrs Is Nothing OrElse ViewFltrs.Opts.ShowInclinometers) And MyS.Inclinometers IsNot Nothing Then
+            For i As Integer = 0 To MyS.Inclinometers.Count - 1
+                If OptShowSelected And i <> iIncl Then Continue For
+                Dim myin = MyS.Inclinometers(i)
+                myin.DrawInclinometerPlanGMP(g, Xo, Yo, Zero, Zero, MyScale, Zero, OptBlack, MarkSize, NoPixels, 0, 0, GMP)
+                If DisplacementCode >= 0 Then myin.DrawInclinometerPolarWithTimeLimitGMP(g, Xo, Yo, Zero, Zero, MyScale, Zero, OptBlack, myin.MyZones(0), mcr, TimeLimit, NoPixels, 0, 0, GMP)
+            Next
+        End If
+        If MyS.Sensors Is Nothing Then Exit Sub
+        For Each mysens In MyS.Sensors
+            mysens.DetectPath.GRP = New System.Drawing.Drawing2D.GraphicsPath
+            If Not mysens.IsVisibleToDraw(ViewFltrs) Then Continue For
+            mysens.DrawPlanGMP(g, Xo, Yo, Zero, Zero, MyScale, Zero, OptBlack, MarkSize, NoPixels, 0, 0, GMP, MyG, MyS.GeneralInfo, OptShowTextMode)
+            If OptShowTilts And mysens.LNG <> 0.0# And mysens.LAT <> 0.0# Then
+                Select Case mysens.GeneralType
+                    Case sensor_type_general.SF_TILTMETER_1D
+                        mysens.DrawTiltMeterPlanGMP_Value(g, Xo, Yo, Zero, Zero, MyScale, Zero, OptBlack, GMP, TimeLimit)
+                    Case sensor_type_general.SF_CRACKMETER_1D
+                        mysens.DrawCrackMeterPlanGMP_Value(g, Xo, Yo, Zero, Zero, MyScale, Zero, OptBlack, GMP, TimeLimit)
+                End Select
+            End If
+        Next
+    End Sub
 End Class
 
 #End Region

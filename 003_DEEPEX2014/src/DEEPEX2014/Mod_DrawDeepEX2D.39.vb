@@ -1,4 +1,4 @@
-Imports DeepEx2.MODprojectInfo
+Imports DEEPEX2014.MODprojectInfo
 Imports System.Drawing
 
 
@@ -16,7 +16,7 @@ Partial Module MOD_DrawDeepEX2D
 
         Public Shared Sub DrawSegmentalPanelTopView(ByRef gr As Graphics, ByRef MyG As MODgraphs.GraphSetting,
                                                         ByRef Nc As MOD_RC_Slab.Node3D,
-                                                        ByRef MyI As DeepEx2.MODprojectInfo.ProjectInformation,
+                                                        ByRef MyI As MODprojectInfo.ProjectInformation,
                                                         ByRef sg As MOD_SegmentalLining.SegmentalLiningPositioned,
                                                         ByRef TD As MOD_SegmentalLining.TunnelSegmentSectionHolder,
                                                         ByRef MyFillBrush As SolidBrush, ByRef Xo As Integer, ByRef Yo As Integer,
@@ -625,7 +625,7 @@ Partial Module MOD_DrawDeepEX2D
         Public Shared Sub DrawTunnelInstanceFocused(ByRef gr As Graphics, ByRef MyN As Integer, ByRef T As MOD_Tunnels.TunnelInstance, ByRef MyWidth As Integer, ByRef MyHeight As Integer,
                                                   ByRef MyG As MODgraphs.GraphSetting,
                                                   Xo As Integer, Yo As Double, ByRef MyPen As Pen, ByRef MyFont As Font, ByRef MyBrush As SolidBrush, ByRef MyBrushF As SolidBrush,
-                                                  ByRef MyI As DeepEx2.MODprojectInfo.ProjectInformation, ByRef P3 As deepEX_3D.MOD_3D_Project.Project3D_Deep,
+                                                  ByRef MyI As MODprojectInfo.ProjectInformation, ByRef P3 As MOD_3D_Project.Project3D_Deep,
                                                   Optional OverrideRingIndex As Integer = -1)
 
 
@@ -656,7 +656,7 @@ Partial Module MOD_DrawDeepEX2D
         Public Shared Sub DrawTunnelInstanceFocusedWithResults(ByRef gr As Graphics, ByRef MyN As Integer, ByRef T As MOD_Tunnels.TunnelInstance,
                                                             ByRef MyWidth As Integer, ByRef MyHeight As Integer,
                                                             Xo As Integer, Yo As Double, ByRef MyPen As Pen, ByRef MyFont As Font, ByRef MyBrush As SolidBrush, ByRef MyBrushF As SolidBrush,
-                                                            ByRef MyI As DeepEx2.MODprojectInfo.ProjectInformation, ByRef P3 As deepEX_3D.MOD_3D_Project.Project3D_Deep,
+                                                            ByRef MyI As MODprojectInfo.ProjectInformation, ByRef P3 As MOD_3D_Project.Project3D_Deep,
                                                             ByRef r As MOD_SegmentalLining.SegmentalJointResultHolder, Optional OverrideRingIndex As Integer = -1)
 
             Dim MYG As MODgraphs.GraphSetting
@@ -689,7 +689,7 @@ Partial Module MOD_DrawDeepEX2D
         ''' </summary>
         Public Shared Sub DrawSegmentalJointStressesTunnelInstances(ByRef gr As Graphics, ByRef MyN As Integer, ByRef L As List(Of MOD_Tunnels.TunnelInstance), ByRef MyG As MODgraphs.GraphSetting,
                                                       ByRef SCLDRAW As Double, Xo As Integer, Yo As Double, ByRef MyPen As Pen, ByRef MyFont As Font, ByRef MyBrush As SolidBrush, ByRef MyBrushF As SolidBrush,
-                                                      ByRef MyI As DeepEx2.MODprojectInfo.ProjectInformation)
+                                                      ByRef MyI As MODprojectInfo.ProjectInformation)
             For Each t In L
                 If t.IsActive(MyN) Then
                     If t.JointResults.Count > 0 Then
@@ -701,14 +701,14 @@ Partial Module MOD_DrawDeepEX2D
 
         Public Shared Sub DrawSegmentalJointStressesListALL(ByRef gr As Graphics, ByRef MyN As Integer, ByRef o As List(Of MOD_SegmentalLining.SegmentalJointResultHolder), ByRef MyG As MODgraphs.GraphSetting,
                                                           ByRef SCLDRAW As Double, Xo As Integer, Yo As Double, ByRef MyPen As Pen, ByRef MyFont As Font, ByRef MyBrush As SolidBrush, ByRef MyBrushF As SolidBrush,
-                                                          ByRef MyI As DeepEx2.MODprojectInfo.ProjectInformation)
+                                                          ByRef MyI As MODprojectInfo.ProjectInformation)
             For Each r In o
                 DrawSegmentalJointStressesALL(gr, MyN, r, MyG, SCLDRAW, Xo, Yo, MyPen, MyFont, MyBrush, MyBrushF, MyI)
             Next
         End Sub
         Public Shared Sub DrawSegmentalJointStressesALL(ByRef gr As Graphics, ByRef MyN As Integer, ByRef o As MOD_SegmentalLining.SegmentalJointResultHolder, ByRef MyG As MODgraphs.GraphSetting,
                                                           ByRef SCLDRAW As Double, Xo As Integer, Yo As Double, ByRef MyPen As Pen, ByRef MyFont As Font, ByRef MyBrush As SolidBrush, ByRef MyBrushF As SolidBrush,
-                                                          ByRef MyI As DeepEx2.MODprojectInfo.ProjectInformation)
+                                                          ByRef MyI As MODprojectInfo.ProjectInformation)
             For Each r In o.L
                 DrawSegmentalJointStresses(gr, MyN, r, MyG, SCLDRAW, Xo, Yo, MyPen, MyFont, MyBrush, MyBrushF, MyI)
             Next
@@ -716,7 +716,7 @@ Partial Module MOD_DrawDeepEX2D
 
         Public Shared Sub DrawSegmentalJointStresses(ByRef gr As Graphics, ByRef MyN As Integer, ByRef r As MOD_SegmentalLining.SegmentalJointResults, ByRef MyG As MODgraphs.GraphSetting,
                                                    ByRef SCLDRAW As Double, Xo As Integer, Yo As Double, ByRef MyPen As Pen, ByRef MyFont As Font, ByRef MyBrush As SolidBrush, ByRef MyBrushF As SolidBrush,
-                                                   ByRef MyI As DeepEx2.MODprojectInfo.ProjectInformation)
+                                                   ByRef MyI As MODprojectInfo.ProjectInformation)
             ' The joint angle is measured from the vertical, so π/2 - THETA gives the direction
             ' the normal stress line is drawn in.
             Dim RAD As Double = Math.PI / 2 - r.THETA

@@ -189,11 +189,11 @@ Partial Module MOD_RCsolver_Calculations
             Dim Result As Double
             Select Case Section_Index
                 Case 0
-                    Result = MyCE.Load_Max(LoadCase.dead).Mxx
+                    Result = MyCE.Load_Max(0).Mxx
                 Case 1
-                    Result = MyCE.Load_Max(LoadCase.live).Mxx
+                    Result = MyCE.Load_Max(1).Mxx
                 Case 2
-                    Result = MyCE.Load_Max(LoadCase.Wind).Mxx
+                    Result = MyCE.Load_Max(2).Mxx
             End Select
             Return Result
         End Function

@@ -238,7 +238,7 @@ Canceled:
                                     If MyString = "" Then MyString = " "
                                 End If
 
-                                Dim MyRDN As New FRM_ResultDiagram_new(30, nDES, iST, , mySliceIndex)
+                                Dim MyRDN As New FRM_ResultDiagram_new(30, nDES, iST, 0, mySliceIndex)
                                 MyRDN.ShowDialog()
                                 UpdateGenTreeNow = True
                                 ' Reset after the dialog closes so the same double-click does not
