@@ -805,6 +805,24 @@ Partial Module MOD_DesignSectionClass
             SlopeSR(0).FactorTiebackShear = SoilCodes(iCode).S(iCase).SlopeFactorForTiebackShear
         End Sub
 
+        ''' <summary>
+        ''' The load type codes (MOD_LoadTypes.LoadType) of the line loads, surcharges and moment
+        ''' loads active in stage MyN, each once, in the order first met.
+        ''' </summary>
+        Public Function ReturnListOfApplicableLoadTypes(ByVal MyN As Integer) As List(Of Integer)
+            Dim L As New List(Of Integer)
+            For Each LL As MOD_LineLoads.LineLoad In LineLoads
+                If LL.IsActive(MyN) And Not L.Contains(LL.Type) Then L.Add(LL.Type)
+            Next
+            For Each Su As MOD_StripSurcharges.Surcharge In Surcharges
+                If Su.IsActive(MyN) And Not L.Contains(Su.Type) Then L.Add(Su.Type)
+            Next
+            For Each M As MOD_PARATIE.MomentLoad In MomentLoads
+                If M.IsActive(MyN) And Not L.Contains(M.Type) Then L.Add(M.Type)
+            Next
+            Return L
+        End Function
+
 
     End Class
 

@@ -37,8 +37,8 @@ Partial Module MOD_DesignSections
         TriangleDown
     End Enum
     Public Enum DS_LoadType
-        UNIFORM_SURCHARGE
-        EARTH_LOAD
+        UNIFORM_SURCHARGE = MOD_LoadTypes.LoadType.LoadType_ES
+        EARTH_LOAD = MOD_LoadTypes.LoadType.LoadType_EH
     End Enum
     Public Enum BasalClac_Equation
         FOUR_CHAPTER_METHOD

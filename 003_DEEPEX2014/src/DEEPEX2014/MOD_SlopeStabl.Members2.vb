@@ -214,7 +214,7 @@ Partial Module MOD_SlopeStabl
         S(2, 0) = "FS min suggested"
         S(3, 0) = "X center (" & MyI.UnitL & ")"
         S(4, 0) = "Z center (" & MyI.UnitL & ")"
-        S(5, 0) = "Radius (" & MyI.UnitL & ")"
+        S(5, 0) = "Method"
         S(6, 0) = "Status"
         For i As Integer = 0 To nST
             Dim r As Integer = i + 1
@@ -223,9 +223,10 @@ Partial Module MOD_SlopeStabl
             If ST.SlopeStabIsCalculated AndAlso ST.SLPcrit.FSrotExists Then
                 S(1, r) = CStr(Math.Round(ST.SLPcrit.FSrot, 3))
                 If ST.FSslopeMinSuggested > 0 Then S(2, r) = CStr(Math.Round(ST.FSslopeMinSuggested, 3)) Else S(2, r) = "-"
-                S(3, r) = CStr(Math.Round(ST.SLPcrit.X, MyI.RoundL))
-                S(4, r) = CStr(Math.Round(ST.SLPcrit.Y, MyI.RoundL))
-                S(5, r) = CStr(Math.Round(ST.SLPcrit.R, MyI.RoundL))
+                S(3, r) = CStr(Math.Round(ST.SLPcrit.X, 3))
+                S(4, r) = CStr(Math.Round(ST.SLPcrit.Y, 3))
+                S(5, r) = "-"
+                If ST.SlopeSur IsNot Nothing AndAlso ST.SlopeSur.TypeDescribe <> "" Then S(5, r) = ST.SlopeSur.TypeDescribe
                 If ST.FSslopeMinSuggested > 0 AndAlso ST.SLPcrit.FSrot < ST.FSslopeMinSuggested Then
                     S(6, r) = "FS below suggested"
                 ElseIf ST.SLPcrit.FSrot < 1 Then
@@ -245,6 +246,33 @@ Partial Module MOD_SlopeStabl
     Partial Public Class SlidingSurface
 
         ''' <summary>
+        ''' Vertical loads of a building's footings (Foot(i, j)) on the slices, as Qy_footings does for
+        ''' the project footings but with the building's fixed factor LF in place of the code factor;
+        ''' P_FootingWithinSlice takes only footings active in stage MyN. With ModifyToLinear the sum is
+        ''' spread over the width y2 - y1. The loads are added to QsurY.
+        ''' </summary>
+        Public Sub Qy_Buildingfootings(ByRef MyN As Integer, ByRef S As SlidingSurface, ByRef DS As DesignSection, ByRef F1(,) As Footing, ByRef y1 As Double, ByRef y2 As Double, ByVal ModifyToLinear As Boolean, ByRef LF As Double, ByRef P3 As Project3D_Deep)
+            If F1 Is Nothing Then Exit Sub
+            Dim m As Integer = S.Slices.GetUpperBound(0)
+            Dim QyArray(m) As Double
+            For i As Integer = 0 To F1.GetUpperBound(0)
+                For j As Integer = 0 To F1.GetUpperBound(1)
+                    If F1(i, j) Is Nothing Then Continue For
+                    For SliceNum As Integer = 0 To m
+                        Try
+                            QyArray(SliceNum) += LF * P_FootingWithinSlice(F1(i, j), MyN, y1, y2, S.Slices(SliceNum).Xs1, S.Slices(SliceNum).Xs2, DS, S.Slices(SliceNum).Zs1, S.Slices(SliceNum).Zs2, P3)
+                        Catch ex As Exception
+                        End Try
+                    Next
+                Next
+            Next
+            For SliceNum As Integer = 0 To m
+                If ModifyToLinear Then QyArray(SliceNum) = QyArray(SliceNum) / Math.Abs(y2 - y1)
+                S.Slices(SliceNum).QsurY += QyArray(SliceNum)
+            Next
+        End Sub
+
+        ''' <summary>
         ''' Minimum slope FS the soil code asks for the stage's slope characterization (0 general,
         ''' 1 excavation, 2 temporary, 3 permanent, 4 extreme seismic, 5 extreme water); where that
         ''' class has no value (&lt;= 0) the general one is used. -1 when the code gives none.
@@ -252,7 +280,7 @@ Partial Module MOD_SlopeStabl
         Public Function Return_MinSuggestedFS(ByRef DS As DesignSection, ByRef SL As SlopeSearch, ByRef tempUserCode As General_SoilCode, ByRef UserSoilCase1 As Integer, ByRef MyN As Integer, ByRef codeName As String, ByVal DIVS As String) As Double
             If tempUserCode Is Nothing OrElse tempUserCode.S Is Nothing Then Return -1
             Dim k As Integer = UserSoilCase1
-            If k < 0 OrElse k > tempUserCode.S.GetUpperBound(0) Then k = 0
+            If k < 0 OrElse k > tempUserCode.S.Count - 1 Then k = 0
             Dim C = tempUserCode.S(k)
             Dim FSmin As Double
             Select Case DS.Staging(0).S(MyN).SlopeCharacterize
@@ -277,7 +305,7 @@ Partial Module MOD_SlopeStabl
                                                    ByRef UserSoilCase1 As Integer, ByRef SL As SlopeSearch, ByRef MyScratch As MOD_ScratchWriter.ScratchWriter)
             If SN Is Nothing Then Exit Sub
             Dim UseAllowable As Boolean = False
-            If SL IsNot Nothing AndAlso Not UseSlopeCodeB Then UseAllowable = (SL.SUP_Type = CONSTANTS_E.Reinforcement_Calc_Type.ALLOWABLE)
+            If Not UseSlopeCodeB Then UseAllowable = (SL.SUP_Type = CONSTANTS_E.Reinforcement_Calc_Type.ALLOWABLE)
             For i As Integer = 0 To SN.Count - 1
                 Try
                     SN(i).DetermineStressRatiosOneStage(MyN, UseAllowable)
@@ -299,15 +327,19 @@ Partial Module MOD_SlopeStabl
             If MobMin >= 1 Then Return 1.0#
             Dim ForceCustom As Boolean = CustomFailureSurface IsNot Nothing AndAlso CustomFailureSurface.PT IsNot Nothing AndAlso CustomFailureSurface.PT.GetUpperBound(0) > 0
 
+            ' ByRef arguments cannot be used inside a lambda, so the trial runs on local copies.
+            Dim lMyN = MyN, lDS = DS, lCode = tempUserCode, lDR = DR_Side, lB = MyB, lSoils = MySoils, lSS = SS, lSLP = SLP, lR = R, lW = Windex, lCase = UserSoilCase1
+            Dim lXg = Xground, lZg = Zground, lUCL = UseCustomLineMode, lPL = PwedgeL, lPR = PwedgeR, lAA = AngleAct, lAP = AnglePas, lCS = CustomFailureSurface, lCodeB = UseSlopeCodeB
+            Dim lY1 = y3Dmin, lY2 = y3Dmax, lRPTL = RPTL, lUseRPTL = UseRPTL, lScr = MyScratch, lP3 = P3
             Dim FSat = Function(mob As Double) As Double
                            Dim T As SlidingSurface = Nothing
                            Me.Copy(Me, T)
-                           Dim SLPc As SlopePoint = SLP
-                           Dim Rc As Double = R
+                           Dim SLPc As SlopePoint = lSLP
+                           Dim Rc As Double = lR
                            Dim Hit As Boolean = False
-                           Dim res As Integer = T.AnalyzeSlopeStabilityCase(MyN, DS, tempUserCode, DR_Side, MyB, MySoils, SS, SLPc, Rc, Windex, UserSoilCase1, Xground, Zground, UseCustomLineMode,
-                                                                            PwedgeL, PwedgeR, AngleAct, AnglePas, CustomFailureSurface, UseSlopeCodeB, y3Dmin, y3Dmax, mob, Hit, RPTL, UseRPTL, ForceCustom,
-                                                                            MyScratch, False, P3.WallSections, P3)
+                           Dim res As Integer = T.AnalyzeSlopeStabilityCase(lMyN, lDS, lCode, lDR, lB, lSoils, lSS, SLPc, Rc, lW, lCase, lXg, lZg, lUCL,
+                                                                            lPL, lPR, lAA, lAP, lCS, lCodeB, lY1, lY2, mob, Hit, lRPTL, lUseRPTL, ForceCustom,
+                                                                            lScr, False, lP3.WallSections, lP3)
                            If res <= 0 OrElse Not T.FSrotExists Then Return Double.NaN
                            Return T.FSrot
                        End Function

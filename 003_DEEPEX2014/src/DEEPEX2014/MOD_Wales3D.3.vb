@@ -150,6 +150,78 @@ Partial Module MOD_Wales3D
             ' ends up inside it.
             wn.WriteEndElement()
         End Sub
+        ''' <summary>
+        ''' Reads back what WriteXMLresults wrote: coordinates, maxima and the stage results, each
+        ''' stage at the position of its ID.
+        ''' </summary>
+        Public Sub ReadXMLresults(ByRef wn As System.Xml.XmlNodeList)
+            Me.MyWaler = New WalerBeamResults
+            Dim L As New List(Of WalerBeamStageResults)
+            For Each x As System.Xml.XmlNode In wn
+                Select Case x.LocalName
+                    Case "x" : MOD_XML.ReadDoubleArrayFromXML(x, Me.MyWaler.x)
+                    Case "y" : MOD_XML.ReadDoubleArrayFromXML(x, Me.MyWaler.y)
+                    Case "l" : MOD_XML.ReadDoubleArrayFromXML(x, Me.MyWaler.l)
+                    Case "iSTRmax" : Me.MyWaler.iSTRmax = CInt(x.InnerText)
+                    Case "MMax" : Me.MyWaler.MMax = CDbl(x.InnerText)
+                    Case "Pmax" : Me.MyWaler.Pmax = CDbl(x.InnerText)
+                    Case "QLmax" : Me.MyWaler.QLmax = CDbl(x.InnerText)
+                    Case "StressCheckMax" : Me.MyWaler.StressCheckMax = CDbl(x.InnerText)
+                    Case "StressCheckMaxM" : Me.MyWaler.StressCheckMaxM = CDbl(x.InnerText)
+                    Case "StressCheckMaxV" : Me.MyWaler.StressCheckMaxV = CDbl(x.InnerText)
+                    Case "Vmax" : Me.MyWaler.Vmax = CDbl(x.InnerText)
+                    Case "Wmax" : Me.MyWaler.Wmax = CDbl(x.InnerText)
+                    Case "WalerBeamStageResults"
+                        Dim R(0) As WalerBeamStageResults
+                        For Each y As System.Xml.XmlNode In x.ChildNodes
+                            Select Case y.LocalName
+                                Case "DYmax" : R(0).DYmax = CDbl(y.InnerText)
+                                Case "ImaxDY" : R(0).ImaxDY = CInt(y.InnerText)
+                                Case "ImaxM" : R(0).ImaxM = CInt(y.InnerText)
+                                Case "ImaxV" : R(0).ImaxV = CInt(y.InnerText)
+                                Case "iSTRmaxM" : R(0).iSTRmaxM = CInt(y.InnerText)
+                                Case "iSTRmaxV" : R(0).iSTRmaxV = CInt(y.InnerText)
+                                Case "Mmax" : R(0).Mmax = CDbl(y.InnerText)
+                                Case "Vmax" : R(0).Vmax = CDbl(y.InnerText)
+                                Case "StressCheckMax" : R(0).StressCheckMax = CDbl(y.InnerText)
+                                Case "StressCheckMaxM" : R(0).StressCheckMaxM = CDbl(y.InnerText)
+                                Case "StressCheckMaxV" : R(0).StressCheckMaxV = CDbl(y.InnerText)
+                                Case "QLmax" : R(0).QLmax = CDbl(y.InnerText)
+                                Case "DYI" : MOD_XML.ReadDoubleArrayFromXML(y, R(0).DYI)
+                                Case "DYJ" : MOD_XML.ReadDoubleArrayFromXML(y, R(0).DYJ)
+                                Case "FS" : MOD_XML.ReadDoubleArrayFromXML(y, R(0).FS)
+                                Case "Lub" : MOD_XML.ReadDoubleArrayFromXML(y, R(0).Lub)
+                                Case "Lux" : MOD_XML.ReadDoubleArrayFromXML(y, R(0).Lux)
+                                Case "Luy" : MOD_XML.ReadDoubleArrayFromXML(y, R(0).Luy)
+                                Case "MI" : MOD_XML.ReadDoubleArrayFromXML(y, R(0).MI)
+                                Case "MJ" : MOD_XML.ReadDoubleArrayFromXML(y, R(0).MJ)
+                                Case "McapL" : MOD_XML.ReadDoubleArrayFromXML(y, R(0).McapL)
+                                Case "McapR" : MOD_XML.ReadDoubleArrayFromXML(y, R(0).McapR)
+                                Case "VcapL" : MOD_XML.ReadDoubleArrayFromXML(y, R(0).VcapL)
+                                Case "VcapR" : MOD_XML.ReadDoubleArrayFromXML(y, R(0).VcapR)
+                                Case "PI" : MOD_XML.ReadDoubleArrayFromXML(y, R(0).PI)
+                                Case "PJ" : MOD_XML.ReadDoubleArrayFromXML(y, R(0).PJ)
+                                Case "VI" : MOD_XML.ReadDoubleArrayFromXML(y, R(0).VI)
+                                Case "VJ" : MOD_XML.ReadDoubleArrayFromXML(y, R(0).VJ)
+                                Case "QL" : MOD_XML.ReadDoubleArrayFromXML(y, R(0).QL)
+                                Case "wi" : MOD_XML.ReadDoubleArrayFromXML(y, R(0).wi)
+                                Case "wj" : MOD_XML.ReadDoubleArrayFromXML(y, R(0).wj)
+                                Case "StressCheck" : MOD_XML.ReadDoubleArrayFromXML(y, R(0).StressCheck)
+                                Case "StressCheckM" : MOD_XML.ReadDoubleArrayFromXML(y, R(0).StressCheckM)
+                                Case "StressCheckV" : MOD_XML.ReadDoubleArrayFromXML(y, R(0).StressCheckV)
+                                Case "MyXML" : MOD_XmlResults.MyXML_Result.ReadXMLArray(y.ChildNodes, R(0).MyXML)
+                            End Select
+                        Next
+                        Dim id As Integer = CInt(x.Attributes("ID").InnerText)
+                        Do While L.Count <= id
+                            L.Add(New WalerBeamStageResults)
+                        Loop
+                        L(id) = R(0)
+                End Select
+            Next
+            If L.Count > 0 Then Me.MyWaler.RES = L.ToArray()
+        End Sub
+
 
 
     End Class

@@ -3,7 +3,7 @@ Namespace DEEPEX2014
 Partial Module MOD_Wales3D
     Partial Class WaleSegment
         Public Enum WalerConstants
-            BRACE_TO_WALE
+            BRACE_TO_WALE = -2 ' end index of a waler made along a bracing line (BracingLineUtilities)
         End Enum
         Public Enum EnumWalerSectionType
             Beam

@@ -19,7 +19,7 @@ Partial Module MODgraphs
         Dim i As Integer, X1 As Integer, X2 As Integer, Y1 As Integer, Y2 As Integer, Y0 As Integer, nX1 As Integer, nY1 As Integer
         Dim SCLx As Double = MyG.ScaleX
         Dim SCLy As Double = MyG.ScaleY
-        Dim MyPAPER0 As PaperSetting
+        Dim MyPAPER0 As System.Drawing.Printing.PageSettings
         Dim sX As Integer, sY As Integer, XMIN As Double, Ymin As Double
 
         Dim MyPen As Pen

@@ -75,7 +75,7 @@ Public Class siltReese
     ''' positive depth below ground. theta (degrees) is the ground slope, whose factor is clamped
     ''' to 0.5..1.8 as for sand.
     ''' </summary>
-    Private Sub Resistances(zz, D, theta, ByRef depth As Double, ByRef pu As Double, ByRef pm As Double)
+    Private Sub Resistances(zz As Double, D As Double, theta As Double, ByRef depth As Double, ByRef pu As Double, ByRef pm As Double)
         Dim z1 As Double = zz - zo + zgeor
         Dim zm As Double = zi - zo + zgeor
         If z1 = 0 Then z1 = z1 - 0.001
@@ -129,7 +129,7 @@ Public Class siltReese
     ''' a midpoint on the parabola, then (D/60, pm), (3D/80, pu) and (6D/80, pu). When the initial
     ''' line meets the parabola beyond D/60 the parabola points are left out.
     ''' </summary>
-    Private Function CurvePoints(zz, D, a, Pmult, Umult, L, ByRef ys As List(Of Double)) As List(Of Double)
+    Private Function CurvePoints(zz As Double, D As Double, a As Double, Pmult As Double, Umult As Double, L As Double, ByRef ys As List(Of Double)) As List(Of Double)
         Dim depth, pult, pm As Double
         Resistances(zz, D, a, depth, pult, pm)
         Dim Lum As Double = 6 * D / 80

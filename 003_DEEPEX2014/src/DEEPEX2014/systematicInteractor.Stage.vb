@@ -4,8 +4,8 @@ Namespace DEEPEX2014
 Partial Friend Class systematicInteractor
     ''' <summary>
     ''' Writes the state of stage stg after ActivateForStage has set the active flags: soil nodes and
-    ''' elements switched off, then every structural group, soil zone changes and the water standing
-    ''' on the surface.
+    ''' elements switched off, then every structural group, soil zone changes, the loads and the water
+    ''' standing on the surface.
     ''' </summary>
     Public Sub recordStage(ByVal stg As Integer, ByVal outputfile As StreamWriter)
         For i = 0 To Nodes.Count - 1
@@ -25,7 +25,9 @@ Partial Friend Class systematicInteractor
         For i = 0 To concretefacings.Count - 1 : concretefacings(i).recordStage(outputfile) : Next
         For i = 0 To soilzones.Count - 1 : soilzones(i).recordStage(outputfile, stg, boring) : Next
         For i = 0 To StoneColumns.Count - 1 : StoneColumns(i).soilzoneFE.recordStage(outputfile, stg, boring) : Next
+        recordStageLoads(stg, outputfile)
         recordStageHydrostaticSurfaceAbove(DS, stg, outputfile)
+        recordStageLoads(stg, outputfile)
     End Sub
 End Class
 End Namespace
