@@ -224,7 +224,7 @@ ExamineRTwall:
 
 CombinedSteelPileWithTimberLagging:
 
-        ' Capacity comes from the stage's wall, DS.Staging(Windex).MyWall, not from MyW.
+        ' The stage's wall instance goes along; the capacity comes from the king piles of MyW.
         VCombinedSheetPile_Wall(MyW, MyN, UnitSys, DS, Wres, DS.Staging(Windex).MyWall)
         If UseWallFS Then
             If MOD_SteelCodes.SteelCodes(DS.MySteelCode).IsService = False Then

@@ -49,11 +49,11 @@ Partial Module MOD_Walls
         VSheetPile_Wall(MyWsec, MyN, MyU, DS, MyW)
     End Sub
 
-    ''' <summary>Combined sheet pile wall: the king piles of the stage wall carry the shear.</summary>
+    ''' <summary>Combined sheet pile wall (of the stage's wall instance): the king piles carry the shear.</summary>
     Public Sub VCombinedSheetPile_Wall(ByRef MyWsec As Wall, ByVal MyN As Integer, ByVal MyU As Integer, ByRef DS As DesignSection,
-                                       ByRef MyW As WallBeamResults, ByRef StageWall As Wall)
+                                       ByRef MyW As WallBeamResults, ByRef Inst As MOD_WallTemplate.WallInstance)
         Dim X As New MyXML_Result
-        Dim V As Double = SteelPileShear(StageWall.Beam, StageWall.UseDoubleChannel, MyN, MyU, DS, X, 1)
+        Dim V As Double = SteelPileShear(MyWsec.Beam, MyWsec.UseDoubleChannel, MyN, MyU, DS, X, 1)
         SetWallShearCapacity(MyW, MyN, V, False)
     End Sub
 

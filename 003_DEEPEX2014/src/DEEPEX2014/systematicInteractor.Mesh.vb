@@ -110,7 +110,7 @@ Partial Friend Class systematicInteractor
         addFootings()
 
         For k = 0 To DS.Trains.Count - 1
-            MOD_TrainLoadCalculator.CalculateTrainTrackLoadFEM(Loads, DS.Trains(k), DS, Project3D, tempUserCodes)
+            MOD_TrainLoadCalculator.TrainLoadCalculator.CalculateTrainTrackLoadFEM(Loads, DS.Trains(k), DS, Project3D, tempUserCodes)
         Next
     End Sub
 

@@ -27,7 +27,7 @@ Partial Friend Class systematicInteractor
         For i = 0 To StoneColumns.Count - 1 : StoneColumns(i).soilzoneFE.recordStage(outputfile, stg, boring) : Next
         recordStageLoads(stg, outputfile)
         recordStageHydrostaticSurfaceAbove(DS, stg, outputfile)
-        recordStageLoads(stg, outputfile)
+        recordStageBodyLoads(stg, outputfile)
     End Sub
 End Class
 End Namespace
