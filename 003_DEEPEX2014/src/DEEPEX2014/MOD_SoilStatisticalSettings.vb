@@ -864,7 +864,7 @@ Module MOD_SoilStatisticalSettings
                 Case Mod_GeneralType.FrictionAngle
                     S.FR = ConfidenceLevelVal
                     ' FRcv follows the design friction angle only for granular soils.
-                    If S.SoilType = Mod_SoilType.GRANULAR Then S.FRcv = ConfidenceLevelVal
+                    If S.SoilType = soilTypes.Sand Then S.FRcv = ConfidenceLevelVal
                     ' KoNC = 1 - sin(phi). For example, 30 degrees gives 0.5.
                     S.KoNC = 1 - Math.Sin(RAD(S.FR))
                 Case Mod_GeneralType.Density : S.gt = ConfidenceLevelVal

@@ -199,7 +199,7 @@ Partial Public Module MOD_WallPerimeters
             Dim NX1 As Integer, NX2 As Integer, NY1 As Integer, NY2 As Integer
             Dim iWS As Integer
             Dim MyMark As New DataSeriesSettings
-            MyMark.MarkStyle = MarkStyle.Cross
+            MyMark.MarkStyle = 1 ' cross
             MyMark.MarkSize = 5
             MyMark.ForeColor = Color.Red
             MyMark.BackColor = Color.White

@@ -512,7 +512,7 @@ Module MOD_XML_Save
                         FRM_Reports.defaultTemplate.ReadXML(xn.ChildNodes)
                     Case "PileAnalysisProfiles"
                         PileAnalysisProfile.ReadXMLList(xn.ChildNodes, PileAnalysisProfiles, P3.GeneralInfo)
-                        Helical.PlateInstallationDisturb = New PlateDisturbanceFactors
+                        MOD_Helical.PlateInstallationDisturb = New PlateDisturbanceFactors
 
 
                     Case "ExtrudedStructures"

@@ -6,7 +6,7 @@ Namespace DEEPEX2014.CalnotoCad
 
 ''' <summary>
 ''' Base command handler. Subclasses override initCommand, nextstep, commit, getSnapPoint and the
-''' click managers. activeCommand equal to Commands.C_NULL means no command is active.
+''' click managers. activeCommand equal to 0 means no command is active.
 ''' </summary>
 Friend Class baseClassCLI
     Friend command_stack As New List(Of String)
@@ -80,12 +80,12 @@ Friend Class baseClassCLI
         End If
 
         If repeat = False Then
-            activeCommand = Commands.C_NULL
+            activeCommand = 0 ' no command
             activeAccessory = Nothing
             flag_RightClickCommits = False
             flag_AddVertexAdvances = True
             getPointer.pointerType = sPointerType.POINTER_PIXEL
-            getPointer.snapType = SNAP_NONE
+            getPointer.snapType = sPointerType.sSnapType.OFF
 
         End If
 
@@ -157,7 +157,7 @@ Friend Class baseClassCLI
 
     Friend Function inCommand() As Boolean
         'Return true if a command is currently active
-        If activeCommand = Commands.C_NULL Then
+        If activeCommand = 0 Then
             Return False
         Else
             Return True
