@@ -110,7 +110,7 @@ Partial Public Class FRM_ConcreteSectionsNew
             Dim v = CDbl(TXT_Bw.Text)
             ' A rectangular section has a single width, so the flange and web widths are kept
             ' equal.
-            If MyC1(LST_ConcreteSections.SelectedIndex).Type = WaleType.Rectangular Then
+            If MyC1(LST_ConcreteSections.SelectedIndex).Type = MOD_ConcreteSections.ConcreteSection.Section_Type_Rectangular Then
                 MyC1(LST_ConcreteSections.SelectedIndex).Bf = v
                 MyC1(LST_ConcreteSections.SelectedIndex).Tw = v
             Else

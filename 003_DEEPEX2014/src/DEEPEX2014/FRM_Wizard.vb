@@ -65,6 +65,7 @@ Partial Public Class FRM_Wizard : Inherits Form
     Public Const ProblemType_GravityWall As Integer = 23
     Public Const ProblemType_SoilnailWall As Integer = 24
     Public Const ProblemType_BreakwaterWall As Integer = 25
+    Public Const ProblemType_BoundedMSEWall As Integer = 26
 #End Region
 
 #Region "DECLARATIONS2"

@@ -218,6 +218,7 @@ Partial Module MOD_InclinoViewer
         Public ReportDepths As Boolean
 
         Public IncludeBottomABSpoint As Boolean
+        Public AddNewReadings As Boolean 'cleared by SlopeIndicator.ImportFromDatabase once the imported readings are processed
 
         Public ShowDescription As Boolean
         Public QuickDescribe As String

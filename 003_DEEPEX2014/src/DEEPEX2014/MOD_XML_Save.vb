@@ -585,7 +585,7 @@ Module MOD_XML_Save
                 ' Default pile profiles are created only when the file had none.
                 Dim PAP As New PileAnalysisProfile(P3.GeneralInfo)
                 PAP.SetDefaultProfiles(PileAnalysisProfiles, P3.GeneralInfo)
-                Helical.PlateInstallationDisturb = New PlateDisturbanceFactors
+                MOD_Helical.PlateInstallationDisturb = New PlateDisturbanceFactors
             End If
             If P3.GeoSections.Count > 0 Then
                 For Each r In P3.GeoSections

@@ -58,6 +58,7 @@ Public Module MODprojectInfo
         Dim RoundF As Integer
         Dim RoundM As Integer
         Dim UnitTemperature As String
+        Dim NumberPrecision As Integer 'precision mode the slope searches run with (Mod_Precision.SetPrecisionMode)
     End Structure
 
     ''' <summary>
