@@ -84,7 +84,7 @@ Friend Class baseClassCLI
             activeAccessory = Nothing
             flag_RightClickCommits = False
             flag_AddVertexAdvances = True
-            getPointer.pointerType = sPointerType.POINTER_PIXEL
+            getPointer.pointerType = sPointerType.sPointerWidget.NORMAL
             getPointer.snapType = sPointerType.sSnapType.OFF
 
         End If
