@@ -29,12 +29,12 @@ Partial Public Class DeepMainElegant
     End Sub
     Private Sub RibbonDrop_AnalysisType_Click(sender As Object, e As EventArgs) Handles RibbonDrop_AnalysisType.ButtonClick
         Dim QuickCalcId As Integer = -1
-        QuickCalcId = DeepEx2.FRM_QuickCalcOptions.nCALC.QCalc_DeltaMesh
+        QuickCalcId = FRM_QuickCalcOptions.nCALC.QCalc_DeltaMesh
         ' Keeps a section that uses both springs and FE from being backed up twice in one click.
         Dim AlreadyBUP As Boolean = False
         Try
             If Project3D.DesignSections(nDesignSection).UseSprings Then
-                QuickCalcId = DeepEx2.FRM_QuickCalcOptions.nCALC.QCalc_DeltaMesh_AndFS
+                QuickCalcId = FRM_QuickCalcOptions.nCALC.QCalc_DeltaMesh_AndFS
 
                 MyBackUp.BackUpProject(Project3D, 1)
                 AlreadyBUP = True

@@ -18,6 +18,7 @@ Partial Public Class DeepMainElegant
     Public DynVideoPause As Boolean = True
     Public ProgressBarBase As Integer = 0
     Public WithEvents gameClient2 As Tutorial.Client.GameClient = New Tutorial.Client.GameClient("clientSettings.json")
+    Public MyServer As Networker.Server.Server
     Public status As Boolean = False
     Public WithEvents sliderTimer As System.Windows.Forms.Timer = New System.Windows.Forms.Timer
 

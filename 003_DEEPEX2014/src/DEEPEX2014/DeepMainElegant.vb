@@ -2,6 +2,8 @@ Namespace DEEPEX2014
 
     Partial Public Class DeepMainElegant
         Inherits System.Windows.Forms.Form
+        ' The 3D viewer's temporary folder (3Dtemp under the temporary files directory), set with the work folders.
+        Public Shared Opath As String
         ''' <summary>
         ''' Every control field here is declared WithEvents, so methods with a Handles clause follow
         ''' the field. Assigning a new instance moves those handlers to the new control, and setting

@@ -480,6 +480,23 @@ Partial Public Class DxLinkWrapperClass
 
 
         End Function
+        ' Templates and sections travel as one-line XML, so each fits one entry of a string list.
+        Public Shared Function WallTemplateToString(ByRef wt As WallTemplateDx) As String
+            Return DeepExLink.Utilities.XML.ExportToSingleLineXmlString(wt)
+        End Function
+
+        Public Shared Function WallTemplateFromString(ByRef wtString As String) As WallTemplateDx
+            Return DeepExLink.Utilities.XML.ImportFromXMLString(Of WallTemplateDx)(wtString)
+        End Function
+
+        Public Shared Function WallSectionToString(ByRef ws As WallSectionDx) As String
+            Return DeepExLink.Utilities.XML.ExportToSingleLineXmlString(ws)
+        End Function
+
+        Public Shared Function WallSectionFromString(ByRef wsString As String) As WallSectionDx
+            Return DeepExLink.Utilities.XML.ImportFromXMLString(Of WallSectionDx)(wsString)
+        End Function
+
 
         ''' <summary>
         ''' Unlike the instance import, this only rebuilds dictionaries and does not call

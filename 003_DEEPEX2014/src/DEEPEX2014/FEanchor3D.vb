@@ -95,6 +95,32 @@ Public Class FEanchor3D
         mesh3d.points(indexP2).addInLines = True
     End Sub
 
+    ''' <summary>
+    ''' Builds the cable between the two ends. An end tied to a structure (tag1, tag2) takes that
+    ''' structure's node there; a free end takes the soil node that addMesh put at the point.
+    ''' </summary>
+    Friend Sub ConstructInterfaces(ByRef System As systematicFEMmodel3D, ByRef eleid As Integer)
+        N1 = getEndNode(System, tag1, x1, y1, z1)
+        N2 = getEndNode(System, tag2, x2, y2, z2)
+        AnchorElement = New DEEPEX2014.FEcable3D(eleid + 1, N1, N2, A, E)
+        eleid = eleid + 1
+    End Sub
+
+    Private Function getEndNode(ByRef System As systematicFEMmodel3D, ByVal conTag As String, ByVal x As Double, ByVal y As Double, ByVal z As Double) As FEnode3D
+        If conTag <> "" Then
+            ' Structures without a point lookup (shells, volumes) fall through to the soil node.
+            Try
+                Dim nd As Object = System.getComponent(conTag).getNode(x, y, z)
+                If TypeOf nd Is FEnode3D Then Return nd
+            Catch ex As MissingMemberException
+            End Try
+        End If
+        For Each nd As FEnode3D In System.soilNodes
+            If Math.Abs(nd.x - x) <= 0.0001 And Math.Abs(nd.y - y) <= 0.0001 And Math.Abs(nd.z - z) <= 0.0001 Then Return nd
+        Next
+        Return Nothing
+    End Function
+
     Public Sub record(ByRef outputfile As System.IO.StreamWriter)
     End Sub
 

@@ -116,7 +116,7 @@ Public Class FRM_BuildingDamageClassProfile
         Dim B As New BuildingScoreClassification
         GetFRM(B)
         TXT_OverallScore.Text = BuildingDamageClassProfileCalculator.CalculateClassScore(B, cOBJ1)
-        TXT_InitialScore.Text = BuildingDamageClassProfileCalculator.RenredexMetroExistingScore(MyBuildingType, B, cOBJ1)
+        TXT_InitialScore.Text = BuildingDamageClassProfileCalculator.AttikoMetroExistingScore(MyBuildingType, B, cOBJ1)
     End Sub
 End Class
 End Namespace

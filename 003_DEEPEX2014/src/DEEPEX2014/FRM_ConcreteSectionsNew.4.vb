@@ -461,6 +461,24 @@ Partial Public Class FRM_ConcreteSectionsNew
         CBX_N_of_stirrup_legs.Items.Add(4)
     End Sub
 
+    ''' <summary>
+    ''' The pile section that holds a wall section of this form, picked by its shape (circular,
+    ''' hollow circular, octagonal, else rectangular) and filled from it.
+    ''' </summary>
+    Private Function addConcreteSectiontoNonhelical(ByRef C As ConcreteSection) As Object
+        Select Case C.Type
+            Case ConcreteSection.Section_Type_Circular
+                Dim NH As New ConcreteCirSec(C.Name) : NH.ParametrizationFromConcreteSection(C) : Return NH
+            Case ConcreteSection.Section_Type_CircularHollow
+                Dim NH As New ConcreteCirHoSec(C.Name) : NH.ParametrizationFromConcreteSection(C) : Return NH
+            Case ConcreteSection.Section_Type_Octagon
+                Dim NH As New ConcreteOctaSec(C.Name) : NH.ParametrizationFromConcreteSection(C) : Return NH
+            Case Else
+                Dim NH As New ConcreteRecSec(C.Name) : NH.ParametrizationFromConcreteSection(C) : Return NH
+        End Select
+    End Function
+
+
 
 End Class
 End Namespace

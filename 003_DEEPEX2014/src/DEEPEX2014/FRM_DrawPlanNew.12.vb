@@ -359,7 +359,7 @@ Partial Public Class FRM_DrawPlanNew
                                 ' The end offset equals the start offset, so the strut runs from
                                 ' the wale back to the wall at the same position along it.
                                 tempStrut3D.OFFset2 = tempStrut3D.OFFset1
-                                tempStrut3D.ConnectEndItemType = ConnectionItemType.WallSegment
+                                tempStrut3D.ConnectEndItemType = Strut3DD.CONNECT_WALLSEGMENT
 
                                 Dim AmaxStages As Integer = TBC_Stages.TabPages.Count - 1
                                 Dim ACurrentStages As Integer = TBC_Stages.SelectedIndex
@@ -380,7 +380,7 @@ Partial Public Class FRM_DrawPlanNew
                                 ' not inherit the wall connection.
                                 tempStrut3D.GENERALTYPE = 0
 
-                                tempStrut3D.ConnectEndItemType = ConnectionItemType.None
+                                tempStrut3D.ConnectEndItemType = Strut3DD.CONNECT_DEFAULT
                                 tempStrut3D.EndConnectionItemTag = ""
 
                                 UpdateGenTreeNow3D = True

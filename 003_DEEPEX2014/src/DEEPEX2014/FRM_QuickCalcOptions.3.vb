@@ -53,6 +53,12 @@ Partial Public Class FRM_QuickCalcOptions
         Drive_Pressure_Adaptive = 25
         FHWA_PECK_CLAY = 26
     End Enum
+    ' Pages the analysis-type button opens. Both open the Paratie page, the one page holding the
+    ' mesh size (TXT_Delta); for spring sections the toe FS then comes from that analysis.
+    Public Enum nCALC
+        QCalc_DeltaMesh = SECTION_OPTIONS.Section_Option_Paratie_Project_OPTIONS
+        QCalc_DeltaMesh_AndFS = SECTION_OPTIONS.Section_Option_Paratie_Project_OPTIONS
+    End Enum
     ' The option pages by number (An = page n of SECTION_OPTIONS), as the OK handler selects them.
     Public Enum MenuItem
         A0 = 0

@@ -15,7 +15,7 @@ Partial Public Class FRM_SummaryPage
         'This call is required by the Windows Form Designer.
         InitializeComponent()
         'Do not use this code to pass in language.(this line is not required by the designer). It doesnt trigger form load event when changing language
-        DEEPEX2014.MODTextTranslator.InitFormLocale()
+        Me.InitFormLocale()
         nSectionCur = nSectionCur1
         ' A negative section index is clamped to 0, so the first design section is shown instead.
         nSectionCur = Math.Max(nSectionCur, 0)

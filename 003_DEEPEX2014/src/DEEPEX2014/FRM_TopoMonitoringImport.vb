@@ -172,7 +172,7 @@ Public Class FRM_TopoMonitoringImport
             If oImport IsNot Nothing Then
                 ' The text-file points are converted to the same raw row type, so the grid, the
                 ' assign buttons and UpdateFromRaw work the same for both imports.
-                RawCoords = Utils.MeasurementsFromTopoPoints(oImport)
+                RawCoords = DeepEx2.Monitoring.Utils.MeasurementsFromTopoPoints(oImport)
                 DGV.DataSource = RawCoords
                 DGV.SelectAll()
             End If

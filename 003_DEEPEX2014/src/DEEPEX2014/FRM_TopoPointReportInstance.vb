@@ -96,7 +96,7 @@ Public Class FRM_TopoPointReportInstance
         Next
 
 
-        Dim tpset As DeepEx2.Monitoring.TopoMonitoring = DeepEx2.Monitoring.TopoMonitoring.GetTopoMonitoring(o.MonitoringGroupTag, MOD_InclinoViewer.MySite.TopoMonitoringGroups)
+        Dim tpset As DeepEx2.Monitoring.TopoMonitoring = MOD_InclinoViewer.MySite.ReturnTopoMonitoringGroupFromTag(o.MonitoringGroupTag)
         CHKL_AVAILABLE_PTS.Items.Clear()
         If tpset IsNot Nothing Then
 

@@ -30,7 +30,7 @@ Public Class FRM_TrainTravelResults
         ' Converts speed per second to per hour: 3600/5280 turns ft/s into mph (88 ft/s gives 60
         ' mph), 3.6 turns m/s into km/h (10 m/s gives 36).
         Dim cv As Double = (3600 / 5280)
-        If Project3D.GeneralInfo.UnitSystem = MOD_3D_Project.ProjectGeneralInfo.eUnitSystemType.US Then
+        If Project3D.GeneralInfo.UnitSystem = MOD_3D_Project.enumUnitSystem.US Then
             g.YAxisTitle = "Speed (mph)"
         Else
             g.YAxisTitle = "Speed (kmh)"

@@ -7,6 +7,13 @@ Imports DeepExCloud
 Namespace DEEPEX2014
 Partial Public Class FRM_linings
     Inherits System.Windows.Forms.Form
+    ' Shapes of a pile wall's concrete diaphragm (ConcreteSection.Type codes) that the size
+    ' update tells apart: the plain section, and the circular one sized through the pipe formula.
+    Private Enum enumType
+        Rectangle = ConcreteSection.Section_Type_Rectangular
+        Pipe = ConcreteSection.Section_Type_Circular
+    End Enum
+
 
 #Region "START"
 #Region "Form"

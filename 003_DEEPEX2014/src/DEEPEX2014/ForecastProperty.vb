@@ -13,6 +13,16 @@ Namespace DEEPEX2014
 ''' </summary>
 Friend Class ForecastProperty
 
+    ' Project unit systems (GeneralInfo.UnitSystem) the forecast tells apart: 1 US (inch-pound
+    ' displacements), 2 metric, 6 the inch system.
+    Private Class Constants
+        Public Enum UNITSYSTEM
+            IPS = 1
+            MET = 2
+            IPSAbbr = 6
+        End Enum
+    End Class
+
     Public Shared Return_Message As String = ""
 
     ''' <summary>

@@ -365,11 +365,11 @@ Partial Public Class FormMainNew
         On Error GoTo L0
 
         Select Case iSide
-            Case DrawMode.GDELETESURCHARGELoad, DrawMode.GDELETELINELoad
+            Case SEL_ITEM_LEFTSURFACE
                 tempSurfaceLine.GenerateFromDpoints(DS.Staging(0).S(MyN).SurfaceL)
-            Case DrawMode.GDELETELOADR
+            Case SEL_ITEM_CENTERSURFACE
                 tempSurfaceLine.GenerateFromDpoints(DS.Staging(1).S(MyN).SurfaceL)
-            Case DrawMode.GDELETESURCHARGERoadLoad
+            Case SEL_ITEM_RIGHTSURFACE
                 ' Without walls only staging 0 exists. With walls, Windex picks the staging, and
                 ' staging 1 is used when no index is passed.
                 If DS.GetNumberOfWalls = 0 Then
@@ -377,7 +377,7 @@ Partial Public Class FormMainNew
                 Else
                     If Windex < 0 Then tempSurfaceLine.GenerateFromDpoints(DS.Staging(1).S(MyN).SurfaceR) Else tempSurfaceLine.GenerateFromDpoints(DS.Staging(Windex).S(MyN).SurfaceR)
                 End If
-            Case DrawMode.GDELETEWATERLOAD
+            Case SEL_ITEM_GROUNDWATER
                 If DS.Water(0, MyN).UseCustomSurface = True Then
 
                     DS.Water(0, MyN).CustomSurface.Copy(DS.Water(0, MyN).CustomSurface, tempSurfaceLine)

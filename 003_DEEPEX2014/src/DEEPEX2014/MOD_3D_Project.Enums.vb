@@ -8,6 +8,14 @@ Partial Module MOD_3D_Project
         Public Enum enumConnectionAtEndType
             ATBRACINGLINE
         End Enum
+        ' The reading an inclinometer's moments are fitted to (InclinometerMomentResult
+        ' .TYPE_INPUT_GRAPH): cumulative A (the default), cumulative B, rotation A.
+        Public Enum enumTYPE_GRAPH_INPUT_Incl
+            Cumulative_A_Axis = 100
+            Cumulative_B_Axis = 101
+            RotOrCumB = 1
+        End Enum
+
     End Class
 End Module
 Partial Module MOD_3D_Project

@@ -198,7 +198,7 @@ Partial Module MOD_3D_Wizard
                 ' the Add.
                 NEWSL.PER_Index = P3.Perimeters3D.Count - 1
                 PLAN_PER.IsOpen = False
-                NEWSL.ConnectionType = ConnectionType.NODE
+                NEWSL.ConnectionType = Slab3D.ConnectionType_Pinned
                 NEWSL.Z = Pts(0).Z
                 NEWSL.Allign = SLAB_ALLIGNMENT.MIDDLE
                 P3.Slabs3D.Add(NEWSL)
@@ -212,7 +212,7 @@ Partial Module MOD_3D_Wizard
                 ReDim NEWSL.IsActive(MAXSTAGES)
                 NEWSL.SetActiveState(MyN, MAXSTAGES, True)
                 NEWSL.PER_Index = IPER_SAME
-                NEWSL.ConnectionType = ConnectionType.NODE
+                NEWSL.ConnectionType = Slab3D.ConnectionType_Pinned
                 NEWSL.SL_Index = SEC
                 NEWSL.Z = Pts(0).Z
                 NEWSL.Allign = SLAB_ALLIGNMENT.MIDDLE
@@ -379,7 +379,7 @@ Partial Module MOD_3D_Wizard
                                 ReDim NEWSL.IsActive(MAXSTAGES)
                                 NEWSL.SetActiveState(MyN, MAXSTAGES, True)
                                 NEWSL.PER_Index = IPER
-                                NEWSL.ConnectionType = ConnectionType.NODE
+                                NEWSL.ConnectionType = Slab3D.ConnectionType_Pinned
                                 NEWSL.SL_Index = SEC
                                 NEWSL.Z = Pts(0).Z
                                 NEWSL.Allign = SLAB_ALLIGNMENT.MIDDLE

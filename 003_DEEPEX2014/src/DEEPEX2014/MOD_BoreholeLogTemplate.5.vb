@@ -478,7 +478,7 @@ Partial Module MOD_BoreholeLogTemplate
                         Width = c.InnerText
                     Case "Height"
                         Height = c.InnerText
-                    Case "Font"
+                    Case "Font", "MyFont"
                         FontFromXML(MyFont, c.ChildNodes)
                 End Select
             Next

@@ -373,6 +373,20 @@ Partial Public Module MOD_Buildings
 
         Return Sz
     End Function
+    ''' <summary>
+    ''' Vertical stress at (x, y, z) from the footings (or base slabs) of every building in BL,
+    ''' each by CalculateSZ3D with the stage and load factor it applies. Returns 0 when BL is
+    ''' Nothing.
+    ''' </summary>
+    Public Function Calculate_SZ_BuildingFootings_AtPoint(ByRef MyN As Integer, ByRef BL As List(Of Building), ByRef x As Double, ByRef y As Double, ByRef z As Double, ByRef v As Double,
+                                                          ByRef ST As Stage, ByRef MyW As WallInstance, ByRef DS As DesignSection, ByRef tempUserCode As General_SoilCode, ByRef P3 As Project3D_Deep) As Double
+        Dim Sz As Double = 0
+        If BL Is Nothing Then Return 0
+        For Each B As Building In BL
+            Sz += CalculateSZ3D(MyN, B, x, y, z, v, tempUserCode, P3)
+        Next
+        Return Sz
+    End Function
 #End Region
 
 #Region "Search unknown number of footings"

@@ -38,7 +38,7 @@ Partial Module MOD_ConcreteSections
             RectangularSection
         End Enum
         Public Enum SECTION_TYPE
-            CIRCULAR
+            CIRCULAR = Section_Type_Circular
         End Enum
     End Class
 End Module
@@ -75,7 +75,7 @@ End Module
 Partial Module MOD_ConcreteSections
     Public Enum section_Type
         Structural_pipe
-        CircularHollow
+        CircularHollow = ConcreteSection.Section_Type_CircularHollow
         Timber
         rectangle
     End Enum

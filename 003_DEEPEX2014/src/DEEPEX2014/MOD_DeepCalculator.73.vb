@@ -324,6 +324,7 @@ Partial Module MOD_DeepCalculator
         ' that are already filled.
         ReDim Preserve S.SoilType(0 To n) ' AS INTEGER
         ReDim Preserve S.InitialUndrained(0 To n) ' AS Boolean
+        ReDim Preserve S.IsExcavated(0 To n) ' AS Boolean
         ReDim Preserve S.SoilIndex(0 To n) 'As Integer
         ReDim Preserve S.LayerIndex(0 To n) ' AS INTEGER
         ReDim Preserve S.k(0 To n) 'As Double

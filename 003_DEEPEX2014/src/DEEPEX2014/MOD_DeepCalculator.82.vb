@@ -259,7 +259,7 @@ Partial Module MOD_DeepCalculator
                     SE.MySupport.WallIndex = 0
                 End If
 
-                If SE.Type = SupportElementTypes.pilecap Then
+                If SE.Type = SupportElement.SupportElementTypes.pilecap Then
                     ' Pile capacity is computed for all stages in one call, so it runs only on
                     ' stage 0 to avoid repeating it.
                     If MyN = 0 Then

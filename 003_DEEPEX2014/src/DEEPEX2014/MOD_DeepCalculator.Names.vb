@@ -27,12 +27,21 @@ Partial Module MOD_DeepCalculator
         None_ = 0
         Su_Only = 1
         ALL = 1 ' every clay undrained (the stage default)
+        Su_Given = 1 ' clay takes its given Su as c (AdjustSoilForUndrainedState mode 1)
         Ignore_Undrained_Soils = 2
         SuFi = 3
     End Enum
     Public Enum Soil_Type_enum
         cohesive = 1
         rock = 5
+    End Enum
+    ' Spring SoilType code of the soil that can be undrained: clay (1), as FEwall tests it.
+    Public Enum SoilCode
+        SoilElementType = 1
+    End Enum
+    ' Stage Water.Mode code of the finite-element ground flow (7, 'FEM' in MODwater's flow code).
+    Public Enum BearingMode
+        FEM_UsingVelocities = 7
     End Enum
 End Module
 End Namespace

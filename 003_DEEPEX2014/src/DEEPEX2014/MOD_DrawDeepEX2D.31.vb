@@ -184,7 +184,7 @@ Dont_Draw_Ground_Surface:
                     For i = 0 To DS.SupportElements.Count - 1
                         ' Piles keep their detect path three MyPile levels down. Every other
                         ' support type uses MySupport.
-                        If DS.SupportElements(i).Type = SupportTypeEnum.Pile Then
+                        If DS.SupportElements(i).Type = SupportElement.SupportElementTypes.Pile Then
                             If DS.SupportElements(i).MyPile.MyPile.MyPile.DetectPath.IsSelected Then
                                 g.DrawPath(myPen, DS.SupportElements(i).MyPile.MyPile.MyPile.DetectPath.GRP)
                             End If

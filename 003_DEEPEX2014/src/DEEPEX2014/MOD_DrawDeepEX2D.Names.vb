@@ -5,6 +5,11 @@
 ' (FormMainNew), 28 axial, 30-32 the stress ratios, 35 hoop (circular shafts), 49/50 waves/flood.
 Namespace DEEPEX2014
 Partial Module MOD_DrawDeepEX2D
+    ' Index 3 of DrawResultsSettings: the net wall line load ("net hor. WL", ResetResultDataSeriesSettings).
+    Public Const ResultsR_NETLINELOAD As Integer = 3
+    ' Draw type handed to Draw_NewSinglePointGraph for that graph: 1, the filled series the other
+    ' pressure graphs pass (the routine then sets it from the series' FillSeries/UseLine).
+    Public Const FontDimensionGlobalGraph As Integer = 1
     Public Enum ResultsSystem
         Deflections = 10
     End Enum

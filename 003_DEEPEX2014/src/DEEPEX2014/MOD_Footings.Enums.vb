@@ -16,5 +16,9 @@ Partial Module MOD_Footings
     Public Enum UNIT_CODE_TYPE
         m
     End Enum
+    ' Item code of a footing in the drawing (FormMainNew's item types: FOOTING = 11).
+    Public Enum idtag
+        footing = 11
+    End Enum
 End Module
 End Namespace

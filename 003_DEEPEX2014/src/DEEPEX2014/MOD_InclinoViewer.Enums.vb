@@ -23,6 +23,10 @@ Partial Module MOD_InclinoViewer
         Units_mm_m
         Units_Feet_in
     End Enum
+    ' Unit codes of MySite.UnitsDx/UnitsDepth, the indices of UnitDescribeString (0 m, 1 ft, 2 mm, 3 in).
+    Public Enum UnitD
+        inches = 3
+    End Enum
     Public Enum UnitsLength
         Thousands
         Millimiters

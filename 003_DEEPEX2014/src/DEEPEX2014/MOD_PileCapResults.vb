@@ -191,6 +191,7 @@ Partial Public Module MOD_PileCapResults
             FT.RES.CapSummaryResults.Cap_RULT_TENS = 0
             FT.RES.CapSummaryResults.FreactionCompMax = 0
             FT.RES.CapSummaryResults.FreactionTensMax = 0
+            FT.RES.CapSummaryResults.SetRDESCOMP = False
 
             ' Every stage gets its own capacity sums, but only stages flagged in IsActive feed the
             ' group summary. The governing capacity is the smallest value over the active stages.

@@ -551,6 +551,32 @@ Partial Module MOD_PileSettlementAnalysis
         End Sub
 
 
+        ''' <summary>
+        ''' Axial capacity of one non-helical pile section by the structural codes: a steel section
+        ''' (SectionType 3) gives Fy·Ra·A of its steel member plus the concrete areas A_Conc_Int and
+        ''' A_Conc_Ext at the design concrete strength; any other section is taken through its
+        ''' concrete section by AxialCapacityUltCSECWithPileSTRcode. With OptUseFS the value is
+        ''' divided by FS to give a design value.
+        ''' </summary>
+        Public Function AxialCapacityUltStructuralCodes(ByRef P3 As Project3D_Deep, ByRef SP As Helical_Pile, ByRef NHsection As Object, ByRef LoadType As Integer, ByRef C As ConcreteCode, ByRef S As Steel_Code,
+                                                        ByRef MyI As ProjectInformation, ByRef TD As TimberDesignCode, ByVal OptUseFS As Boolean, ByVal FS As Double,
+                                                        ByVal IsConfinedInRockB As Boolean, ByVal A_Conc_Int As Double, ByVal A_Conc_Ext As Double) As Double
+            Dim FAxial As Double
+            If NHsection.SectionType = 3 Then
+                Dim BM As SteelBeam = NHsection.getSteelSection
+                FAxial = BM.Fy * S.Ra * BM.A * MyI.ConvFY
+                If LoadType >= 0 And (A_Conc_Int + A_Conc_Ext) > 0 Then
+                    Dim CSEC As ConcreteSection = NHsection.getConcreteSection
+                    Dim FY, ExtraLoadConcreteFac As Double
+                    C.ReturnDesignFyFc(CSEC.Fc, FY, CSEC.Fy, ExtraLoadConcreteFac, False, 6)
+                    FAxial += FY * (A_Conc_Int + A_Conc_Ext) * MyI.ConvFY
+                End If
+            Else
+                FAxial = AxialCapacityUltCSECWithPileSTRcode(SP, LoadType, C, S, MyI, NHsection.getConcreteSection, P3.Concrete, P3.RebarSteel)
+            End If
+            If OptUseFS And FS > 0 Then FAxial /= FS
+            Return FAxial
+        End Function
         Public Function AxialCapacityUltCSECWithPileSTRcode(ByRef SP As Helical_Pile, ByRef LoadType As Integer, ByRef C As ConcreteCode, ByRef S As Steel_Code, ByRef MyI As ProjectInformation, ByRef CSEC As ConcreteSection, ByRef Concrete() As StructuralMaterial, ByRef RebarSteel() As StructuralMaterial) As Double
             'Gives the ultimate axial capacity of the concrete  section needed for static helical pile analysis
             Dim FAxial As Double

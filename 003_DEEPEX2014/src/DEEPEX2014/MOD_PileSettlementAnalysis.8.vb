@@ -206,6 +206,79 @@ Partial Module MOD_PileSettlementAnalysis
 
 
         End Function
+        ''' <summary>
+        ''' Soil volume displaced per unit length of a non-helical pile at trace i: the section's
+        ''' getVolume (area, plugged or not) of the length segment holding the point, tapered by
+        ''' its position in the segment, converted to project lengths squared.
+        ''' </summary>
+        Function setSoilDisplacedVolumeVNH(ByRef SP As StressPoint, ByRef i As Integer, ByRef isPlugged As Boolean, ByRef ProjectInfo As ProjectInformation, ByRef HP As Helical_Pile, ByRef NonHelicalSections As List(Of Object))
+            Dim MyL = Math.Sqrt((SP.X(i) - SP.X(0)) ^ 2 + (SP.Z(i) - SP.Z(0)) ^ 2)
+            Dim Den As Integer
+            For AA As Integer = 1 To HP.Li.Count
+                If HP.Li(AA - 1).isWithIn(MyL) Then
+                    Den = AA - 1
+                    Exit For
+                End If
+            Next
+            Dim sectionPercent As Single = (MyL - HP.Li(Den).Li) / HP.Li(Den).dL
+            If HP.Li(Den).IsTampered Then
+                Return NonHelicalSections(HP.Li(Den).NonHelicalIndex).getVolume(isPlugged, sectionPercent, HP.Li(Den).PreviousSection, True) * ProjectInfo.ConvDX ^ 2
+            Else
+                Return NonHelicalSections(HP.Li(Den).NonHelicalIndex).getVolume(isPlugged) * ProjectInfo.ConvDX ^ 2
+            End If
+        End Function
+        ''' <summary>
+        ''' Per stage, takes the governing (lowest) allowable and ultimate loads over the active
+        ''' settlement criteria that reach an ultimate load into PYcriteria(n).PallGEO/yALLGEO and
+        ''' PultGEO/yUltGEO, and raises the compression GEO stress ratio of the stage to the applied
+        ''' compression Fx over that allowable load when it governs.
+        ''' </summary>
+        Public Sub SetStressRatios_PYresponseList(ByRef DS As DesignSection, ByRef RES As HelicalPileResults, ByRef MyL As LoadGroup)
+            If RES.PYcriteria Is Nothing Then Exit Sub
+            For n As Integer = 0 To Math.Min(RES.IsActive.GetUpperBound(0), RES.PYcriteria.GetUpperBound(0))
+                Dim IsSet As Boolean = False
+                RES.PYcriteria(n).PallGEO = 0
+                RES.PYcriteria(n).yALLGEO = 0
+                RES.PYcriteria(n).PultGEO = 0
+                RES.PYcriteria(n).yUltGEO = 0
+                If RES.PYcriteria(n).HasPult Is Nothing Then Continue For
+                For k As Integer = 0 To RES.PYcriteria(n).HasPult.GetUpperBound(0)
+                    If RES.PYcriteria(n).HasPult(k) And MOD_Helical.PileSettlementCriteria(k).IsActive Then
+                        If Not IsSet OrElse RES.PYcriteria(n).Pall(k) < RES.PYcriteria(n).PallGEO Then
+                            RES.PYcriteria(n).PallGEO = RES.PYcriteria(n).Pall(k)
+                            RES.PYcriteria(n).yALLGEO = RES.PYcriteria(n).yAll(k)
+                        End If
+                        If Not IsSet OrElse RES.PYcriteria(n).Pult(k) < RES.PYcriteria(n).PultGEO Then
+                            RES.PYcriteria(n).PultGEO = RES.PYcriteria(n).Pult(k)
+                            RES.PYcriteria(n).yUltGEO = RES.PYcriteria(n).yUlt(k)
+                        End If
+                        IsSet = True
+                    End If
+                Next
+                If RES.IsActive(n) And RES.PYcriteria(n).PallGEO > 0 Then
+                    Dim rat As Double = Math.Max(RES.Fx(n), 0.0#) / RES.PYcriteria(n).PallGEO
+                    If rat > RES.StressCheckGEOcomp(n) Then
+                        RES.StressCheckGEOcomp(n) = rat
+                        RES.StressCheckGEO(n) = Math.Max(RES.StressCheckGEOcomp(n), RES.StressCheckGEOtension(n))
+                    End If
+                End If
+            Next
+        End Sub
+        ''' <summary>
+        ''' True when an active stage has a settlement-governed allowable load (PallGEO > 0);
+        ''' Pmin then returns the lowest of them.
+        ''' </summary>
+        Public Function PYresponseList_CriticalPallGEO(ByRef DS As DesignSection, ByRef Pmin As Double, ByRef RES As HelicalPileResults, ByRef MyL As LoadGroup) As Boolean
+            If RES.PYcriteria Is Nothing Then Return False
+            Dim found As Boolean = False
+            For n As Integer = 0 To Math.Min(RES.IsActive.GetUpperBound(0), RES.PYcriteria.GetUpperBound(0))
+                If RES.IsActive(n) And RES.PYcriteria(n).PallGEO > 0 Then
+                    If Not found OrElse RES.PYcriteria(n).PallGEO < Pmin Then Pmin = RES.PYcriteria(n).PallGEO
+                    found = True
+                End If
+            Next
+            Return found
+        End Function
         Function setOmegaNH(ByRef SP As StressPoint, ByRef i As Integer, ByRef ProjectInfo As ProjectInformation, ByRef HP As Helical_Pile, ByRef NonHelicalSections As List(Of Object))
             Dim MyL = Math.Sqrt((SP.X(i) - SP.X(0)) ^ 2 + (SP.Z(i) - SP.Z(0)) ^ 2)
             Dim AA As Integer

@@ -31,6 +31,11 @@ Public Module MOD_PileStrFactors
         Public Const ID_IBC_2015 As Integer = 0
         Public Const ID_AASHTO_LRFD_6 As Integer = 1
         Public Const ID_NYC_2014 As Integer = 2
+        ' Material keys of the factor cases (MaterialType): 1 steel core inside the pile (interior),
+        ' 2 external steel pipe/tube/casing, 3 non-prestressed reinforcement (rebar).
+        Public Const Steel_Csection_Interior As Integer = 1
+        Public Const Steel_Csection_ExtNONconnected As Integer = 2
+        Public Const reinforcement As Integer = 3
         ''' <summary>
         ''' Fills P with one entry per code in ID order: IBC 2015 at index 0, AASHTO LRFD at 1 and
         ''' NYC 2014 at 2. This order matches the ID_ constants and each entry's MyID, so P(ID)

@@ -19,5 +19,12 @@ Partial Module MOD_ProjectManagement
         DIAPHRAGM = 4
         SW = 5
     End Enum
+    ' General crew types of the construction team, in the order of the crews tree (1. Wall,
+    ' 2. Excavation & Hauling, 3. Supports) and of T.Crews(0..2) in SetDefaultConstructionTeam.
+    Public Enum CPT
+        CPT_WALL = 0
+        CPT_EXC = 1
+        CPT_TB = 2
+    End Enum
 End Module
 End Namespace

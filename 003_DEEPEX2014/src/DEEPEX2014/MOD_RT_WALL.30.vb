@@ -139,7 +139,7 @@ Partial Module MOD_RT_WALL
 
 
             np.MyPile.MyPile.Name = "P" & n + 2
-            np.MyPile.MyPile.Type = PileType.Elem1Dpile
+            np.MyPile.MyPile.Type = 1 ' 1D element pile, as Footing.AddPile sets it
             np.MyPile.MyPile.isHelical = False
             np.MyPile.MyPile.Angle = 90
 

@@ -67,6 +67,9 @@ Partial Module MOD_RT_WALL
     Public Enum AnchoredWallType
         SingleTierPileBeam
     End Enum
+    ' RT_Wall.GeneralType of a pier wall (piers of width WidthH at spacing SpaceH): type 1, the one
+    ' the 12.73 file flag sets (0 general, 2 helical piles, 3 infill zones).
+    Public Const RT_Wall_General_S_Pier As Integer = 1
 End Module
 Partial Module MOD_RT_WALL
     Public Enum ElementTyp

@@ -43,7 +43,7 @@ Partial Module MOD_ResultsFile
             If tempFileName = "" Then
                 Dim fd As SaveFileDialog = New SaveFileDialog
                 fd.Filter = "DeepEX Results File (*.DEEPR)|*.DEEPR"
-                If (fd.ShowDialog() = Windows.Forms.DialogResult.OK) Then
+                If (fd.ShowDialog() = System.Windows.Forms.DialogResult.OK) Then
                     tempFileName = fd.FileName
                 Else
                     Exit Sub
@@ -656,7 +656,7 @@ Partial Module MOD_ResultsFile
             If tempFileName = "" Then
                 Dim fd As OpenFileDialog = New OpenFileDialog
                 fd.Filter = "DeepEX Results File (*.DEEPR)|*.DEEPR"
-                If (fd.ShowDialog() = Windows.Forms.DialogResult.OK) Then
+                If (fd.ShowDialog() = System.Windows.Forms.DialogResult.OK) Then
                     tempFileName = fd.FileName
                 Else
                     Exit Sub

@@ -286,6 +286,7 @@ Partial Module MOD_SegmentalLining
         Public External_HasChamfer As Boolean
         Public External_Chamfer As Double
         Public rConvex As Double '- for convex sealant face
+        Public nSnaps As Integer = 12 '- steps the convex face is drawn with (at least 1)
 
         ''' <summary>
         ''' Shared by every joint, so tags stay unique across all lists. Starting at -1 makes the

@@ -125,7 +125,7 @@ Partial Module MOD_StageClass
             ' case-sensitive.
             w.WriteElementString("Use_FS_HYD_ForOpt", CStr(USE_FS_HYD_ForOpt))
             w.WriteElementString("FS_ROT_WALL_CAPACITY_OPTION", CStr(FS_ROT_WALL_CAPACITY_OPTION))
-            w.WriteElementString("FS_ROT_SOIL_PASSIVE_ABOVE_SUP_OPTION", "Me.FS_ROT_SOIL_PASSIVE_ABOVE_SUP_OPTION")
+            w.WriteElementString("FS_ROT_SOIL_PASSIVE_ABOVE_SUP_OPTION", CStr(FS_ROT_SOIL_PASSIVE_ABOVE_SUP_OPTION))
             w.WriteElementString("UserWallMCAP", CStr(UserWallMCAP))
             w.WriteElementString("CircularFS_SlopeMethod", CStr(CircularFS_SlopeMethod))
             w.WriteElementString("UseAutoSchedule", CStr(UseAutoSchedule))
@@ -403,6 +403,302 @@ Partial Module MOD_StageClass
             ' Closes StageMethods. Each helper above must leave the writer at the same nesting
             ' depth it found, or this call closes the wrong element.
             w.WriteEndElement()
+        End Sub
+        ''' <summary>
+        ''' Reads back the StageMethods element written by WriteMethodsToXML, by the same element names.
+        ''' Unknown elements are ignored and absent ones keep their values.
+        ''' </summary>
+        Public Sub ReadMethodsXML(ByRef wn As System.Xml.XmlNodeList)
+            For Each xn As System.Xml.XmlNode In wn
+                Select Case xn.LocalName
+                    Case "AnalyzeSlopeStability" : AnalyzeSlopeStability = xn.InnerText
+                    Case "Calculate_BasalFS" : Calculate_BasalFS = xn.InnerText
+                    Case "WallConditions" : WallConditions = xn.InnerText
+                    Case "PerformConsolidation" : PerformConsolidation = xn.InnerText
+                    Case "PerformStrengthReductionAnalysis" : PerformStrengthReductionAnalysis = xn.InnerText
+                    Case "Clough_Calculate" : Clough_Calculate = xn.InnerText
+                    Case "Converge" : Converge = xn.InnerText
+                    Case "Drive_PressureMethod" : Drive_PressureMethod = xn.InnerText
+                    Case "DriveType_PressuresBelowGrade" : DriveType_PressuresBelowGrade = xn.InnerText
+                    Case "Drive_ActiveSlopeSettingsBelowGrade.PressureStart" : Drive_ActiveSlopeSettingsBelowGrade.PressureStart = xn.InnerText
+                    Case "Drive_ActiveSlopeSettingsBelowGrade.ActiveSlope" : Drive_ActiveSlopeSettingsBelowGrade.ActiveSlope = xn.InnerText
+                    Case "Drive_ActiveSlopeSettingsBelowGrade.ActiveSlopeBelowGWT" : Drive_ActiveSlopeSettingsBelowGrade.ActiveSlopeBelowGWT = xn.InnerText
+                    Case "Drive_ActiveSlopeSettingsBelowGrade.UseH" : Drive_ActiveSlopeSettingsBelowGrade.UseH = xn.InnerText
+                    Case "Drive_ActiveSlopeSettingsBelowGrade.mH" : Drive_ActiveSlopeSettingsBelowGrade.mH = xn.InnerText
+                    Case "Bearing_Capacity_Equation" : Bearing_Capacity_Equation = xn.InnerText
+                    Case "Drive_Ka_Htri" : Drive_Ka_Htri = xn.InnerText
+                    Case "Drive_Ka_HtriBot" : Drive_Ka_HtriBot = xn.InnerText
+                    Case "Drive_Ka_Mult" : Drive_Ka_Mult = xn.InnerText
+                    Case "Drive_KaKoRat" : Drive_KaKoRat = xn.InnerText
+                    Case "Drive_Use3D" : Drive_Use3D = xn.InnerText
+                    Case "Drive_3DUseSimpleWedge" : Drive_3DUseSimpleWedge = xn.InnerText
+                    Case "Drive_TwoStep_RM1" : Drive_TwoStep_RM1 = xn.InnerText
+                    Case "Drive_TwoStep_RM2" : Drive_TwoStep_RM2 = xn.InnerText
+                    Case "Drive_TwoStep_PERCENT" : Drive_TwoStep_PERCENT = xn.InnerText
+                    Case "mClay" : mClay = xn.InnerText
+                    Case "Drive_KaTrap_UseHdefinition" : Drive_KaTrap_UseHdefinition = xn.InnerText
+                    Case "Drive_AdaptiveApparent_HtriangType" : Drive_AdaptiveApparent_HtriangType = xn.InnerText
+                    Case "Drive_AdaptiveApparent_HsupBot" : Drive_AdaptiveApparent_HsupBot = xn.InnerText
+                    Case "Drive_AdaptiveApparent_HsupTop" : Drive_AdaptiveApparent_HsupTop = xn.InnerText
+                    Case "Drive_AdaptiveApparent_PressureMethod" : Drive_AdaptiveApparent_PressureMethod = xn.InnerText
+                    Case "Drive_AdaptiveApparent_mKa" : Drive_AdaptiveApparent_mKa = xn.InnerText
+                    Case "Drive_AdaptiveApparent_UsePeckForSu" : Drive_AdaptiveApparent_UsePeckForSu = xn.InnerText
+                    Case "Drive_AdaptiveApparent_mHthrust" : Drive_AdaptiveApparent_mHthrust = xn.InnerText
+                    Case "Drive_UseHfromBrokenSlope" : Drive_UseHfromBrokenSlope = xn.InnerText
+                    Case "Drive_FluidPressureMode" : Drive_FluidPressureMode = xn.InnerText
+                    Case "mDriveFluid_GWT" : mDriveFluid_GWT = xn.InnerText
+                    Case "mDriveFluid_AboveGWT" : mDriveFluid_AboveGWT = xn.InnerText
+                    Case "FixedEarth" : FixedEarth = xn.InnerText
+                    Case "FreeEarth" : FreeEarth = xn.InnerText
+                    Case "UseRowesMomentReduction" : UseRowesMomentReduction = xn.InnerText
+                    Case "FS_STR_Wall" : FS_STR_Wall = xn.InnerText
+                    Case "Multi_Auto" : Multi_Auto = xn.InnerText
+                    Case "Multi_DistributeF" : Multi_DistributeF = xn.InnerText
+                    Case "Multi_Fixed" : Multi_Fixed = xn.InnerText
+                    Case "Mutli_PreviousDx" : Mutli_PreviousDx = xn.InnerText
+                    Case "Resist_PressureMethod" : Resist_PressureMethod = xn.InnerText
+                    Case "Resist_Ko_M" : Resist_Ko_M = xn.InnerText
+                    Case "Resist_KpDIV" : Resist_KpDIV = xn.InnerText
+                    Case "Resist_IgnorePassiveForEmbedmentDepth" : Resist_IgnorePassiveForEmbedmentDepth = xn.InnerText
+                    Case "Resist_IgnorePasssiveDepth" : Resist_IgnorePasssiveDepth = xn.InnerText
+                    Case "RES_PassiveSlopeSettings.PressureStart" : RES_PassiveSlopeSettings.PressureStart = xn.InnerText
+                    Case "RES_PassiveSlopeSettings.DepthToStart" : RES_PassiveSlopeSettings.DepthToStart = xn.InnerText
+                    Case "RES_PassiveSlopeSettings.PassiveSlope" : RES_PassiveSlopeSettings.PassiveSlope = xn.InnerText
+                    Case "RES_PassiveSlopeSettings.PassiveSlopeBelowGWT" : RES_PassiveSlopeSettings.PassiveSlopeBelowGWT = xn.InnerText
+                    Case "RES_Use3D" : RES_Use3D = xn.InnerText
+                    Case "RES_PassiveSofteningDepth" : RES_PassiveSofteningDepth = xn.InnerText
+                    Case "RES_UsePassiveSofteningCohesion" : RES_UsePassiveSofteningCohesion = xn.InnerText
+                    Case "Stage_Duration" : Stage_Duration = xn.InnerText
+                    Case "Stage_Overlap" : Stage_Overlap = xn.InnerText
+                    Case "UndrainedAnalysis" : UndrainedAnalysis = xn.InnerText
+                    Case "Use_FS_Embed" : Use_FS_Embed = xn.InnerText
+                    Case "Use_FS_PAS" : Use_FS_PAS = xn.InnerText
+                    Case "Use_FS_ROT" : Use_FS_ROT = xn.InnerText
+                    Case "Use_FS_ROT_NETMETHOD" : Use_FS_ROT_NETMETHOD = xn.InnerText
+                    Case "Use_FS_Circular" : Use_FS_Circular = xn.InnerText
+                    Case "Use_FS_TipWedge" : Use_FS_TipWedge = xn.InnerText
+                    Case "Use_FS_AxialGeotech_ForOpt" : Use_FS_AxialGeotech_ForOpt = xn.InnerText
+                    Case "Use_FS_HYD_ForOpt" : USE_FS_HYD_ForOpt = xn.InnerText
+                    Case "FS_ROT_WALL_CAPACITY_OPTION" : FS_ROT_WALL_CAPACITY_OPTION = xn.InnerText
+                    Case "FS_ROT_SOIL_PASSIVE_ABOVE_SUP_OPTION" : FS_ROT_SOIL_PASSIVE_ABOVE_SUP_OPTION = xn.InnerText
+                    Case "UserWallMCAP" : UserWallMCAP = xn.InnerText
+                    Case "CircularFS_SlopeMethod" : CircularFS_SlopeMethod = xn.InnerText
+                    Case "UseAutoSchedule" : UseAutoSchedule = xn.InnerText
+                    Case "UseCost" : UseCost = xn.InnerText
+                    Case "UseWallAxial" : UseWallAxial = xn.InnerText
+                    Case "IncludeWallWeight" : IncludeWallWeight = xn.InnerText
+                    Case "UseWallFRA" : UseWallFRA = xn.InnerText
+                    Case "UseWallFRP" : UseWallFRP = xn.InnerText
+                    Case "UseWallFS" : UseWallFS = xn.InnerText
+                    Case "UseWallKaC" : UseWallKaC = xn.InnerText
+                    Case "UseWallKpC" : UseWallKpC = xn.InnerText
+                    Case "RESIST_KP_EQUATION_DFR" : RESIST_KP_EQUATION_DFR = xn.InnerText
+                    Case "SETTL_Calc" : SETTL_Calc = xn.InnerText
+                    Case "SETTL_DcminF" : SETTL_DcminF = xn.InnerText
+                    Case "SETTL_DsF" : SETTL_DsF = xn.InnerText
+                    Case "SETTL_nD" : SETTL_nD = xn.InnerText
+                    Case "SETTL_Spring_Clough" : SETTL_Spring_Clough = xn.InnerText
+                    Case "SETTL_SupportsArePermanent" : SETTL_SupportsArePermanent = xn.InnerText
+                    Case "SETTL_iFP" : SETTL_iFP = xn.InnerText
+                    Case "Clough_Factors" : Clough_Factors = xn.InnerText
+                    Case "SETTL_RAT_CANT" : SETTL_RAT_CANT = xn.InnerText
+                    Case "SETTL_RAT_SUP_INPLACE" : SETTL_RAT_SUP_INPLACE = xn.InnerText
+                    Case "SETTL_RAT_SUP_REMOVED" : SETTL_RAT_SUP_REMOVED = xn.InnerText
+                    Case "STRIP_UseParatie" : STRIP_UseParatie = xn.InnerText
+                    Case "STRIP_BETA" : STRIP_BETA = xn.InnerText
+                    Case "Use_Zcut" : Use_Zcut = xn.InnerText
+                    Case "Zcut" : Zcut = xn.InnerText
+                    Case "WallBeamAnalysisType" : WallBeamAnalysisType = xn.InnerText
+                    Case "WallBeam_NegativeMomentPercent" : WallBeam_NegativeMomentPercent = xn.InnerText
+                    Case "SoilCode_Case" : SoilCode_Case = xn.InnerText
+                    Case "SoilCode_Index" : SoilCode_Index = xn.InnerText
+                    Case "SoilCode_Use" : SoilCode_Use = xn.InnerText
+                    Case "UseMultipleCodes" : UseMultipleCodes = xn.InnerText
+                    Case "mElasticLoads" : mElasticLoads = xn.InnerText
+                    Case "UsePassiveInteractionFactor" : UsePassiveInteractionFactor = xn.InnerText
+                    Case "DeadManInteractionFactor" : DeadManInteractionFactor = xn.InnerText
+                    Case "EQ_ax" : EQ_ax = xn.InnerText
+                    Case "EQ_ay" : EQ_ay = xn.InnerText
+                    Case "EQ_UseCodeAx" : EQ_UseCodeAx = xn.InnerText
+                    Case "EQ_CodeIndex" : EQ_CodeIndex = xn.InnerText
+                    Case "EQ_Hexc" : EQ_Hexc = xn.InnerText
+                    Case "EQ_Method" : EQ_Method = xn.InnerText
+                    Case "EQ_Use" : EQ_Use = xn.InnerText
+                    Case "EQ_B" : EQ_B = xn.InnerText
+                    Case "EQ_kFlag" : EQ_kFlag = xn.InnerText
+                    Case "EQ_Ru" : EQ_Ru = xn.InnerText
+                    Case "EQ_Ubot" : EQ_Ubot = xn.InnerText
+                    Case "EQ_Utop" : EQ_Utop = xn.InnerText
+                    Case "EQ_Zbot" : EQ_Zbot = xn.InnerText
+                    Case "EQ_Ztop" : EQ_Ztop = xn.InnerText
+                    Case "EQ_aHbase" : EQ_aHbase = xn.InnerText
+                    Case "EQ_aMax" : EQ_aMax = xn.InnerText
+                    Case "EQ_DXallowDes" : EQ_DXallowDes = xn.InnerText
+                    Case "EQ_Gamma" : EQ_Gamma = xn.InnerText
+                    Case "EQ_R" : EQ_R = xn.InnerText
+                    Case "EQ_kH" : EQ_kH = xn.InnerText
+                    Case "EQ_Kv_DH" : EQ_Kv_DH = xn.InnerText
+                    Case "EQ_S" : EQ_S = xn.InnerText
+                    Case "EQ_St" : EQ_St = xn.InnerText
+                    Case "EQ_Tc" : EQ_Tc = xn.InnerText
+                    Case "EQ_vMax" : EQ_vMax = xn.InnerText
+                    Case "EQ_VmaxByAmax" : EQ_VmaxByAmax = xn.InnerText
+                    Case "EQ_ZS" : EQ_ZS = xn.InnerText
+                    Case "EQ_Fo" : EQ_Fo = xn.InnerText
+                    Case "EQ_WallIsRigid" : EQ_WallIsRigid = xn.InnerText
+                    Case "EQ_Rmethod" : EQ_Rmethod = xn.InnerText
+                    Case "EQ_ITA_alpha" : EQ_ITA_alpha = xn.InnerText
+                    Case "EQ_ITA_beta" : EQ_ITA_beta = xn.InnerText
+                    Case "EQ_ITA_Us" : EQ_ITA_Us = xn.InnerText
+                    Case "EQ_UseWallInertia" : EQ_UseWallInertia = xn.InnerText
+                    Case "EQ_UseCustomHwall" : EQ_UseCustomHwall = xn.InnerText
+                    Case "EQ_Hwall" : EQ_Hwall = xn.InnerText
+                    Case "EQ_HydroDynamic_UsePressures" : EQ_HydroDynamic_UsePressures = xn.InnerText
+                    Case "EQ_UseCustomTrapezoid" : EQ_UseCustomTrapezoid = xn.InnerText
+                    Case "EQ_TrapTopPercent" : EQ_TrapTopPercent = xn.InnerText
+                    Case "EQ_IgnoreFreeWaterHydrodynamic" : EQ_IgnoreFreeWaterHydrodynamic = xn.InnerText
+                    Case "EQ_UseAutoActiveSearchFX_EQ" : EQ_UseAutoActiveSearchFX_EQ = xn.InnerText
+                    Case "EQ_MO_TO_ROCK" : EQ_MO_TO_ROCK = xn.InnerText
+                    Case "MononobeFormulation" : MononobeFormulation = xn.InnerText
+                    Case "UseNetWaterForceMethod" : UseNetWaterForceMethod = xn.InnerText
+                    Case "Use50PerCentLimitStiffProfiles" : Use50PerCentLimitStiffProfiles = xn.InnerText
+                    Case "Use_UserTiebackGEOFS" : Use_UserTiebackGEOFS = xn.InnerText
+                    Case "FS_TiebackGEO" : FS_TiebackGEO = xn.InnerText
+                    Case "TiebackSTRmode" : TiebackSTRmode = xn.InnerText
+                    Case "FS_TiebackSTR" : FS_TiebackSTR = xn.InnerText
+                    Case "PassiveMaxPressure" : PassiveMaxPressure = xn.InnerText
+                    Case "UseMaxPassivePressure" : UseMaxPassivePressure = xn.InnerText
+                    Case "UseElasticityRigidityEquations" : UseElasticityRigidityEquations = xn.InnerText
+                    Case "PARATIE_UseConventionalFS" : PARATIE_UseConventionalFS = xn.InnerText
+                    Case "UseLongTermConditions" : UseLongTermConditions = xn.InnerText
+                    Case "WedgeSettings.UseWedgeOptimization" : WedgeSettings.UseWedgeOptimization = xn.InnerText
+                    Case "WedgeSettings.WEDGE_ADJUST_FOR_LIMITS" : WedgeSettings.WEDGE_ADJUST_FOR_LIMITS = xn.InnerText
+                    Case "WedgeSettings.Wedge_PAS_DX" : WedgeSettings.Wedge_PAS_DX = xn.InnerText
+                    Case "WedgeSettings.Wedge_ACT_DX" : WedgeSettings.Wedge_ACT_DX = xn.InnerText
+                    Case "WedgeSettings.Wedge_ForceACT" : WedgeSettings.Wedge_ForceACT = xn.InnerText
+                    Case "WedgeSettings.Wedge_ForcePAS" : WedgeSettings.Wedge_ForcePAS = xn.InnerText
+                    Case "WedgeSettings.Wedge_ACTmax" : WedgeSettings.Wedge_ACTmax = xn.InnerText
+                    Case "WedgeSettings.Wedge_ACTmin" : WedgeSettings.Wedge_ACTmin = xn.InnerText
+                    Case "WedgeSettings.Wedge_PASmax" : WedgeSettings.Wedge_PASmax = xn.InnerText
+                    Case "WedgeSettings.Wedge_PASmin" : WedgeSettings.Wedge_PASmin = xn.InnerText
+                    Case "WedgeSettings.WedgeAnalysisType" : WedgeSettings.WedgeAnalysisType = xn.InnerText
+                    Case "WedgeSettings.UsePressureRatingMethod" : WedgeSettings.UsePressureRatingMethod = xn.InnerText
+                    Case "WedgeSettings.THETA" : WedgeSettings.THETA = xn.InnerText
+                    Case "WedgeSettings.UseDistributionAngleActive" : WedgeSettings.UseDistributionAngleActive = xn.InnerText
+                    Case "WedgeSettings.UseActivePressureSmoothing" : WedgeSettings.UseActivePressureSmoothing = xn.InnerText
+                    Case "WedgeSettings.SmoothingErrorValue" : WedgeSettings.SmoothingErrorValue = xn.InnerText
+                    Case "WedgeSettings.SmoothingError" : WedgeSettings.SmoothingError = xn.InnerText
+                    Case "WedgeSettings.CulmansApproach" : WedgeSettings.CulmansApproach = xn.InnerText
+                    Case "WedgeSettings.SmoothPassivePressures" : WedgeSettings.SmoothPassivePressures = xn.InnerText
+                    Case "UseDifferentCenterWaterEL" : UseDifferentCenterWaterEL = xn.InnerText
+                    Case "OptionStoreIntermediateSlopes" : OptionStoreIntermediateSlopes = xn.InnerText
+                    Case "IncludeWallFrictionForClays" : IncludeWallFrictionForClays = xn.InnerText
+                    Case "SlopeCharacterize" : SlopeCharacterize = xn.InnerText
+                    Case "FSslopeMinSuggested" : FSslopeMinSuggested = xn.InnerText
+                    Case "CALTRANS_Settings.AssumeNegativeDisplacementAtBase" : CALTRANS_Settings.AssumeNegativeDisplacementAtBase = xn.InnerText
+                    Case "CALTRANS_Settings.mTopStrut" : CALTRANS_Settings.mTopStrut = xn.InnerText
+                    Case "CALTRANS_Settings.MultiplyTopStrutForce" : CALTRANS_Settings.MultiplyTopStrutForce = xn.InnerText
+                    Case "CALTRANS_Settings.NegPercentDX" : CALTRANS_Settings.NegPercentDX = xn.InnerText
+                    Case "CALTRANS_Settings.UseCantileverDeflectionMethod" : CALTRANS_Settings.UseCantileverDeflectionMethod = xn.InnerText
+                    Case "CALTRANS_Settings.DoFixDepthPercent" : CALTRANS_Settings.DoFixDepthPercent = xn.InnerText
+                    Case "CALTRANS_Settings.OptModifyWL2" : CALTRANS_Settings.OptModifyWL2 = xn.InnerText
+                    Case "CALTRANS_Settings.WLbyVAL" : CALTRANS_Settings.WLbyVAL = xn.InnerText
+                    Case "Calculate_AxialGEO" : Calculate_AxialGEO = xn.InnerText
+                    Case "UseSlopeAutoSearchStartSurface" : UseSlopeAutoSearchStartSurface = xn.InnerText
+                    Case "UseArcLengthControl" : UseArcLengthControl = xn.InnerText
+                    Case "Algorithm" : Algorithm = xn.InnerText
+                    Case "combineAlgos" : combineAlgos = xn.InnerText
+                    Case "substepMethod" : substepMethod = xn.InnerText
+                    Case "desired_min_it" : desired_min_it = xn.InnerText
+                    Case "desired_max_it" : desired_max_it = xn.InnerText
+                    Case "max_iterations" : max_iterations = xn.InnerText
+                    Case "over_relaxation" : over_relaxation = xn.InnerText
+                    Case "UseCustomFEtolerance" : UseCustomFEtolerance = xn.InnerText
+                    Case "FE_ConvergeTolerance" : FE_ConvergeTolerance = xn.InnerText
+                    Case "FE_resetdisps" : FE_resetdisps = xn.InnerText
+                    Case "FE_InitialSubStepIncrement" : FE_InitialSubStepIncrement = xn.InnerText
+                    Case "FE_SubStepRelativeTolerance" : FE_SubStepRelativeTolerance = xn.InnerText
+                    Case "AnalysisType" : AnalysisType = xn.InnerText
+                    Case "dynaDt" : dynaDt = xn.InnerText
+                    Case "dynaN" : dynaN = xn.InnerText
+                    Case "EQanalysisType" : EQanalysisType = xn.InnerText
+                    Case "UseEQx" : UseEQx = xn.InnerText
+                    Case "UseEQz" : UseEQz = xn.InnerText
+                    Case "multiplyEQx" : multiplyEQx = xn.InnerText
+                    Case "multiplyEQz" : multiplyEQz = xn.InnerText
+                    Case "EQxTimeHistoryId" : EQxTimeHistoryId = xn.InnerText
+                    Case "EQzTimeHistoryId" : EQzTimeHistoryId = xn.InnerText
+                    Case "Water.IsTidal" : Water.IsTidal = xn.InnerText
+                    Case "UseCustomFSpiles" : UseCustomFSpiles = xn.InnerText
+                    Case "FS_PILE_SHAFT" : FS_PILE_SHAFT = xn.InnerText
+                    Case "FS_PILE_BEARING" : FS_PILE_BEARING = xn.InnerText
+                    Case "PileSTRcode" : PileSTRcode = xn.InnerText
+                    Case "InclinoReadType" : InclinoReadType = xn.InnerText
+                    Case "FHWA_PECK_SOFT_CLAY_METHOD" : FHWA_PECK_SOFT_CLAY_METHOD = xn.InnerText
+                    Case "IncludeRTsoilRESM" : IncludeRTsoilRESM = xn.InnerText
+                    Case "WallModelAsLaggingBetweenWalers" : WallModelAsLaggingBetweenWalers = xn.InnerText
+                    Case "PHI_MSE_REINF_STR" : PHI_MSE_REINF_STR = xn.InnerText
+                    Case "GravityWallSupportMoments" : GravityWallSupportMoments = xn.InnerText
+                    Case "MSE_Sliding_METHOD" : MSE_Sliding_METHOD = xn.InnerText
+                    Case "HasMSE_FSsliding" : HasMSE_FSsliding = xn.InnerText
+                    Case "FS_Sliding_MSE" : FS_Sliding_MSE = xn.InnerText
+                    Case "MSE_Bearing_METHOD" : MSE_Bearing_METHOD = xn.InnerText
+                    Case "HasMSE_FSbearing" : HasMSE_FSbearing = xn.InnerText
+                    Case "FS_Bearing_MSE" : FS_Bearing_MSE = xn.InnerText
+                    Case "FS_ROT_MSE" : FS_ROT_MSE = xn.InnerText
+                    Case "GRAV_BEARING_AVERAGE_MULT_SUPPORTS" : GRAV_BEARING_AVERAGE_MULT_SUPPORTS = xn.InnerText
+                    Case "GRAV_BEARING_NREACT_AT_CENTER_LARGE_FS_ROT" : GRAV_BEARING_NREACT_AT_CENTER_LARGE_FS_ROT = xn.InnerText
+                    Case "MSE_REINF_METHOD" : MSE_REINF_METHOD = xn.InnerText
+                    Case "MSE_ExamineLEMmobilization" : MSE_ExamineLEMmobilization = xn.InnerText
+                    Case "MSE_LEMmob_FS" : MSE_LEMmob_FS = xn.InnerText
+                    Case "MSE_LEMmob_UseMidPoint" : MSE_LEMmob_UseMidPoint = xn.InnerText
+                    Case "MSE_LEMmob_ForceMETHOD" : MSE_LEMmob_ForceMETHOD = xn.InnerText
+                    Case "MSE_CoherentPressureDiagram" : MSE_CoherentPressureDiagram = xn.InnerText
+                    Case "FHWA_UseRotationalFS_ForBasal" : FHWA_UseRotationalFS_ForBasal = xn.InnerText
+                    Case "LimitCantileverShear" : LimitCantileverShear = xn.InnerText
+                    Case "ShearLimitCantileveFactor" : ShearLimitCantileveFactor = xn.InnerText
+                    Case "FHWA_UseWaterThrustInTrapezoid" : FHWA_UseWaterThrustInTrapezoid = xn.InnerText
+                    Case "FHWA_MultiplyWaterByKaMult" : FHWA_MultiplyWaterByKaMult = xn.InnerText
+                    Case "FS_RES_HeelBlocks" : FS_RES_HeelBlocks = xn.InnerText
+                    Case "Stage_EndDate" : Stage_EndDate = CDate(xn.InnerText)
+                    Case "Stage_StartDate" : Stage_StartDate = CDate(xn.InnerText)
+                    Case "EQ_SoilType" : EQ_SoilType = xn.InnerText
+                    Case "TUNNEL_LOAD_COMB_TAG" : TUNNEL_LOAD_COMB_TAG = xn.InnerText
+                    Case "BasalFS_Methods" : BasalFSmethod.ReadXMLlist(xn.ChildNodes, BasalFS_Methods)
+                    Case "MultCode" : MultCodeUse.ReadXMLlist(xn.ChildNodes, MultCode)
+                    Case "ActiveCFS"
+                        If ActiveCFS Is Nothing Then ActiveCFS = New ActivePassivePressureCalculator()
+                        ActiveCFS.ReadXML(xn.ChildNodes)
+                    Case "PassiveCFS"
+                        If PassiveCFS Is Nothing Then PassiveCFS = New ActivePassivePressureCalculator()
+                        PassiveCFS.ReadXML(xn.ChildNodes)
+                    Case "ArchingSettingsNL"
+                        If ArchingSettingsNL Is Nothing Then ArchingSettingsNL = New ArchingEquationsLEM()
+                        ArchingSettingsNL.ReadXML(xn.ChildNodes)
+                    Case "SheetPileCorrosionSettings"
+                        If SheetPileCorrosionSettings Is Nothing Then SheetPileCorrosionSettings = New SheetPileCorrosion()
+                        SheetPileCorrosionSettings.ReadXML(xn.ChildNodes)
+                    Case "UPRESSL" : ReadCustomPressureEnvelopeXML(xn, UPRESSL)
+                    Case "UPRESSR" : ReadCustomPressureEnvelopeXML(xn, UPRESSR)
+                    Case "DR_PRESS" : ReadCustomPressureEnvelopeXML(xn, DR_PRESS)
+                    Case "RES_PRESS" : ReadCustomPressureEnvelopeXML(xn, RES_PRESS)
+                    Case "EQ_PRESS" : ReadCustomPressureEnvelopeXML(xn, EQ_Press)
+                    Case "SlopeAutoSearchStart" : SlopeAutoSearchStart.ReadFromXML(xn)
+                    Case "CustomSlopeSurface" : SurfaceLine.ReadXMLlist(xn.ChildNodes, CustomSlopeSurface)
+                    Case "MinDrivingPressures" : MinPressureOpts.ReadFromXML(xn.ChildNodes)
+                    Case "RollerCompact" : RollerLoad.ReadXMLlist(xn.ChildNodes, RollerCompact)
+                    Case "WaveAnalysisSettings" : WaveSettings.ReadXML(xn.ChildNodes)
+                    Case "InclinometerMomentResult"
+                        InclinoRead = New InclinometerMomentResult
+                        InclinoRead.ReadXML(xn.ChildNodes)
+                    Case "SoilReinforcementStageParameters" : SoilReinforcementOpts.ReadXML(xn.ChildNodes)
+                    Case "MSEenvelope_Generic" : MSEenvelope_Generic.ReadXML(xn.ChildNodes)
+                    Case "MSEenvelope_Strips" : MSEenvelope_Strips.ReadXML(xn.ChildNodes)
+                    Case "MSEenvelope_WireGrids" : MSEenvelope_WireGrids.ReadXML(xn.ChildNodes)
+                    Case "FloodSettings" : FloodSettings.ReadXML(xn.ChildNodes)
+                    Case "UnsatSettings" : UnsatSettings.ReadFromXML(xn.ChildNodes)
+                End Select
+            Next
         End Sub
 
 

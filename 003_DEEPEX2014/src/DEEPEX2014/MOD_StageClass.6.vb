@@ -403,7 +403,7 @@ Partial Module MOD_StageClass
             Select Case MSE_REINF_METHOD
                 Case 0
                     Select Case SupportType
-                        Case tb.TBL8
+                        Case 8 ' support type 8 (TBL8)
                             Return 1
                         Case Else
                             Return 2

@@ -7,6 +7,18 @@ Public Module MOD_StageHolders
     ''' <summary>
     ''' Wres starts empty and is not included in Clone or in the XML.
     ''' </summary>
+    ''' <summary>
+    ''' Codes of WallInstance.DFrictionType, how the wall friction delta is given: none (0), a
+    ''' percentage of the soil's phi (1, DFRP) or a set value in degrees (2, DFR).
+    ''' </summary>
+    Public Class [Structure]
+        Public Enum TanRelationships
+            None = 0
+            PhiR = 1
+            SetValue = 2
+        End Enum
+    End Class
+
     Public Class StageHolder '  HOLDS THE WALL, THE GROUND WATER THE SOIL and the stages 
         Public MyWall As New MOD_WallTemplate.WallInstance
         Public RT_Wal As New MOD_RT_WALL.RT_Wall

@@ -489,6 +489,33 @@ Partial Module MOD_SteelBeamCalculator
             Return Min(FyMPA, Returnvalue)
         End Function
 
+        ''' <summary>
+        ''' Compressive strength pc of BS 5950-1 Annex C (Perry strut formula) for slenderness Lamda,
+        ''' design strength Fy (user units) and buckling curve Curve (1 a, 2 b, 3 c, 4 d as
+        ''' BS5950_ReturnBucklingCurve numbers them; 0 is taken as a). Returned in the units of Fy.
+        ''' </summary>
+        Public Function BS5950_Return_pc(ByRef Lamda As Double, ByRef Fy As Double, ByRef Curve As Integer, ByRef MyI As ProjectInformation) As Double
+            Dim py As Double = Fy
+            If Not MyI.UnitSystem = 2 Then
+                py *= UnitConvert(1).fc / UnitConvert(MyI.UnitSystem - 1).fc
+            End If
+            ' Robertson constants of Annex C.2 per curve
+            Dim aRob As Double() = {2.0, 2.0, 3.5, 5.5, 8.0}
+            Dim a As Double = aRob(Math.Min(Math.Max(Curve, 0), 4))
+            Const E As Double = 205000.0
+            Dim pc As Double = py
+            If Lamda > 0 Then
+                Dim pE As Double = PI ^ 2 * E / Lamda ^ 2
+                Dim Lamda0 As Double = 0.2 * Sqrt(PI ^ 2 * E / py)
+                Dim eta As Double = Math.Max(a * (Lamda - Lamda0) / 1000, 0)
+                Dim phi As Double = (py + (eta + 1) * pE) / 2
+                pc = pE * py / (phi + Sqrt(phi ^ 2 - pE * py))
+            End If
+            If Not MyI.UnitSystem = 2 Then
+                pc *= UnitConvert(MyI.UnitSystem - 1).fc / UnitConvert(1).fc
+            End If
+            Return pc
+        End Function
         'Basic force calculation return value in N
         Public Function BS5950_Pc_Force_BasicEquation(ByRef S As SteelBeam, ByRef Lamda As Double, ByRef Aeff As Double, ByRef Fy As Double, ByRef SectionClass As Integer, ByRef Curve As Integer, ByRef MyI As ProjectInformation, ByRef MyCalc As MyXML_Result) As Double
             Dim MyPC, Pc_BasicForce As Double

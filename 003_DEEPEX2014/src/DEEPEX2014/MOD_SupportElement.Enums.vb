@@ -6,7 +6,8 @@ Partial Module MOD_SupportElement
             BRACING_LINE
         End Enum
         Public Enum SupportElementTypes
-            Pile
+            Pile = 4 ' SupportElement.Type of a pile (4, as SupportElementGroup counts piles and MOD_3D_Project sets them)
+            pilecap = 4 ' the same pile type, whose elements get their pile capacity
         End Enum
         Public Enum enumSupportElementType
             HelicalPile

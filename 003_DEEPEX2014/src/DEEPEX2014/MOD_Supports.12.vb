@@ -349,6 +349,26 @@ Partial Module MOD_Supports
             End Try
         End Sub
 
+        ''' <summary>
+        ''' Building loads on the soil reinforcement: each footing of every building active in the
+        ''' stage is applied as a line footing, as SoilReinf_LineFootingsSur does for the project
+        ''' footings.
+        ''' </summary>
+        Public Shared Sub SoilReinf_BuildingsSur(ByRef MyN As Integer, ByRef BL As List(Of Building), ByRef R As SoilReinforcementStageResult, ByRef MyW As WallResults, ByRef Xwall As Double, ByRef Ywall As Double, ByRef ST As Stage, ByRef MyU As Integer, ByRef MySoils As List(Of Soil), ByRef DS As DesignSection, ByRef tempUserCode As General_SoilCode, ByRef MyWi As WallInstance, ByRef P3 As Project3D_Deep, ByRef Hexc As Double, UseFavorableFactor As Boolean)
+            Dim ExcavationEffectPress As Double = Math.Max(Hexc * 0.5, 1)
+            Dim BottomEvanEffectPress As Double = ExcavationEffectPress
+            Try
+                For Each B As Building In BL
+                    If B.IsActive(Math.Min(MyN, B.IsActive.GetUpperBound(0))) = False Or B.Foot Is Nothing Then Continue For
+                    For Each F As Footing In B.Foot
+                        If F.IsActive(MyN) = True Then Call SoilReinf_Line_FootingSur(MyN, R, F, MyW, Xwall, MyW.RES.y, ST, MyU, DS, tempUserCode, ExcavationEffectPress, BottomEvanEffectPress, MyWi, P3, UseFavorableFactor)
+                    Next
+                Next
+            Catch ex As Exception
+
+            End Try
+        End Sub
+
         Public Shared Sub SoilReinf_Line_FootingSur(ByRef MyN As Integer, ByRef RL As SoilReinforcementStageResult, ByRef FT As Footing, ByRef MyW As WallResults, ByRef Xwall As Double, ByRef Ywall As Double, ByRef ST As Stage, ByRef MyU As Integer, ByRef DS As DesignSection, ByRef tempUserCode As General_SoilCode, Yplus As Double, Yminus As Double, ByRef MyWi As WallInstance, ByRef P3 As Project3D_Deep, UseFavorableFactor As Boolean)
             'APPLY LINE FOOTING vertical SURCHARGE ON SOIL REINFORCEMENT
             'The Footing is a point load from the top

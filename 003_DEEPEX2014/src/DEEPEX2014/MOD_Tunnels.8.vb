@@ -403,7 +403,7 @@ Partial Module MOD_Tunnels
 			End If
 			t.x = tX
 			Select Case MyST.SHAPE_TYPE
-				Case TunnelSection.SECTION_SHAPE_CIRCULAR
+				Case TunnelSection.SHAPE_CIRCULAR
 					' ottiene lo strato di replacement
 					Dim mlINI As LiningSection
 					Dim mlFIN As LiningSection = P3.Linings(MyST.LiningId_final)
@@ -431,19 +431,19 @@ Partial Module MOD_Tunnels
 						' 3, d = 1.8 gives Asin(0.6), cosine 0.8, so tz = z - 2.4.
 						tz = z - MyRR * Math.Cos(holder)
 					End If
-				Case TunnelSection.SECTION_SHAPE_SINGLE_VAULT, TunnelSection.SECTION_SHAPE_DOUBLE_VAULT
+				Case TunnelSection.SHAPE_HORSESHOE, TunnelSection.SHAPE_OVAL
 					' si assume la calotta ancora circolare e misurata dalla mezzeria
 
 					If MyST.HasTunnelFiller Then
 
 					End If
-				Case TunnelSection.SECTION_SHAPE_INVERT
+				Case TunnelSection.SHAPE_BOX
 					' Only the base lining thickness is added here, measured up from the instance
 					' z.
 					Dim mlINI As LiningSection = P3.Linings(MyST.LiningId_base)
 					tz = z + mlINI.heq
 					' il bottom si prende l'heq SOLO dello strato finale
-				Case TunnelSection.SECTION_SHAPE_TUNNEL_PLAT
+				Case TunnelSection.SHAPE_USER
 					Dim mlFIN As LiningSection = P3.Linings(MyST.LiningId_final)
 					tz = z + mlFIN.heq * P3.GeneralInfo.ConvDX
 			End Select

@@ -6,6 +6,93 @@ Partial Module MOD_Wales3D
     Partial Public Class WaleSegment
 
         ''' <summary>
+        ''' Writes the loading patterns as one GENNAME element holding a WaleLoadingPattern element
+        ''' per pattern, read back by ReadWaleLoadingPatternsXML.
+        ''' </summary>
+        Public Shared Sub WriteWaleLoadingPatternsToXML(ByRef wn As Xml.XmlWriter, ByVal GENNAME As String, ByVal ID As String, ByRef L As List(Of WaleLoadingPattern))
+            wn.WriteStartElement(GENNAME)
+            wn.WriteAttributeString("ID", ID)
+            Dim i As Integer = -1
+            For Each hs As WaleLoadingPattern In L
+                i += 1
+                wn.WriteStartElement("WaleLoadingPattern")
+                wn.WriteAttributeString("ID", i)
+                wn.WriteElementString("DSindex", hs.DSindex)
+                wn.WriteElementString("SPindex", hs.SPindex)
+                wn.WriteElementString("L1", hs.L1)
+                wn.WriteElementString("L2", hs.L2)
+                wn.WriteEndElement()
+            Next
+            wn.WriteEndElement()
+        End Sub
+        ''' <summary>
+        ''' L is cleared first and gets one pattern per child element, in document order.
+        ''' </summary>
+        Public Shared Sub ReadWaleLoadingPatternsXML(ByRef wn As Xml.XmlNodeList, ByRef L As List(Of WaleLoadingPattern))
+            L.Clear()
+            For Each X As Xml.XmlNode In wn
+                Dim hs As New WaleLoadingPattern
+                ReadWaleLoadingPatternXML(X.ChildNodes, hs)
+                L.Add(hs)
+            Next
+        End Sub
+        Public Shared Sub WriteHYDwaleLocationDataToXML(ByRef wn As Xml.XmlWriter, ByVal GENNAME As String, ByVal ID As String, ByRef h As HYDwaleLocationData)
+            wn.WriteStartElement(GENNAME)
+            wn.WriteAttributeString("ID", ID)
+            wn.WriteElementString("OptLocateFromEnd", h.OptLocateFromEnd)
+            wn.WriteElementString("IsOnlyJoint", h.IsOnlyJoint)
+            wn.WriteElementString("xStart", h.xStart)
+            wn.WriteElementString("Lhyd", h.Lhyd)
+            wn.WriteEndElement()
+        End Sub
+        Public Shared Sub ReadHYDwaleLocationDataToXML(ByRef wn As Xml.XmlNodeList, ByRef h As HYDwaleLocationData)
+            For Each X As Xml.XmlNode In wn
+                Select Case X.LocalName
+                    Case "OptLocateFromEnd" : h.OptLocateFromEnd = X.InnerText
+                    Case "IsOnlyJoint" : h.IsOnlyJoint = X.InnerText
+                    Case "xStart" : h.xStart = X.InnerText
+                    Case "Lhyd" : h.Lhyd = X.InnerText
+                End Select
+            Next
+        End Sub
+        ''' <summary>
+        ''' Writes a hydraulic wale segment; its two end nodes as NN1.X ... NN2.Z.
+        ''' </summary>
+        Public Shared Sub WriteHYDsegToXML(ByRef wn As Xml.XmlWriter, ByVal GENNAME As String, ByVal ID As String, ByRef h As HYDwaleSEG)
+            wn.WriteStartElement(GENNAME)
+            wn.WriteAttributeString("ID", ID)
+            wn.WriteElementString("Type", h.Type)
+            wn.WriteElementString("L1", h.L1)
+            wn.WriteElementString("L2", h.L2)
+            wn.WriteElementString("NN1.X", h.NN1.X)
+            wn.WriteElementString("NN1.Y", h.NN1.Y)
+            wn.WriteElementString("NN1.Z", h.NN1.Z)
+            wn.WriteElementString("NN2.X", h.NN2.X)
+            wn.WriteElementString("NN2.Y", h.NN2.Y)
+            wn.WriteElementString("NN2.Z", h.NN2.Z)
+            wn.WriteElementString("JointStart_Free", h.JointStart_Free)
+            wn.WriteElementString("JointEnd_Free", h.JointEnd_Free)
+            wn.WriteEndElement()
+        End Sub
+        Public Shared Sub ReadHYDsegToXML(ByRef wn As Xml.XmlNodeList, ByRef h As HYDwaleSEG)
+            For Each X As Xml.XmlNode In wn
+                Select Case X.LocalName
+                    Case "Type" : h.Type = X.InnerText
+                    Case "L1" : h.L1 = X.InnerText
+                    Case "L2" : h.L2 = X.InnerText
+                    Case "NN1.X" : h.NN1.X = X.InnerText
+                    Case "NN1.Y" : h.NN1.Y = X.InnerText
+                    Case "NN1.Z" : h.NN1.Z = X.InnerText
+                    Case "NN2.X" : h.NN2.X = X.InnerText
+                    Case "NN2.Y" : h.NN2.Y = X.InnerText
+                    Case "NN2.Z" : h.NN2.Z = X.InnerText
+                    Case "JointStart_Free" : h.JointStart_Free = X.InnerText
+                    Case "JointEnd_Free" : h.JointEnd_Free = X.InnerText
+                End Select
+            Next
+        End Sub
+
+        ''' <summary>
         ''' Fills hs from child elements by local name. Unknown names are skipped, and a missing
         ''' element leaves the existing value in hs.
         ''' </summary>

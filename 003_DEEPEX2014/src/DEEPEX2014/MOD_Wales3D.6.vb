@@ -611,7 +611,7 @@ Partial Module MOD_Wales3D
                         Dim myBeam As New SteelBeam
                         myBeam.D = P3.TimberWalerSections(Me.WL_Index).D
                         myBeam.bf = P3.TimberWalerSections(Me.WL_Index).b
-                        myBeam.Section = CInt(SectionKey.Timber)
+                        myBeam.Section = WalerType.TIMBER
                         ' BETA is ByRef, so the caller's variable is also set to 90 after a timber
                         ' wale is drawn.
                         BETA = 90

@@ -73,6 +73,99 @@ Partial Module MOD_Wales3D
         End Function
 
         ''' <summary>
+        ''' Walers that take on the axial load leaving waler iW at its start (LookFromStart) or end
+        ''' in stage MyN: the active waler met there, then the one met at that waler's far end, and
+        ''' so on, while each bend stays within MaxBendRAD of a straight line (a square corner
+        ''' passes no axial load). iW itself is not listed.
+        ''' </summary>
+        Public Function ListOfConnectedWalesFrom(ByVal iW As Integer, ByVal LookFromStart As Boolean, ByRef W As List(Of WaleSegment), ByVal MyN As Integer, ByVal MaxBendRAD As Double, ByRef NN As List(Of NODE), ByRef NV As List(Of NODE_VAR), ByRef WP As List(Of WallPerimeter), ByVal OptConsiderWalerEXT As Boolean) As List(Of Integer)
+            Dim L As New List(Of Integer)
+            Dim Cur As Integer = iW
+            Dim AtStart As Boolean = LookFromStart
+            Do
+                Dim SharedIsStart As Boolean
+                Dim nxt As Integer = W(Cur).FindMatchingWaleIndex(OptConsiderWalerEXT, W, AtStart, NN, NV, WP, SharedIsStart, MyN)
+                If nxt < 0 OrElse nxt = iW OrElse L.Contains(nxt) Then Exit Do
+                Dim OnStart, ThisAtStart As Boolean
+                Dim d As Double = W(Cur).GetAngleBetweenMatchingWales(W, W(nxt), NN, NV, WP, OptConsiderWalerEXT, OnStart, ThisAtStart)
+                If Math.PI - d > MaxBendRAD Then Exit Do
+                L.Add(nxt)
+                Cur = nxt
+                AtStart = Not SharedIsStart
+            Loop
+            Return L
+        End Function
+
+        ''' <summary>
+        ''' Passes the axial force at this waler's end shared with W2 on to W2, as the part of it
+        ''' along W2 (|cos| of the angle between them), entering W2 at the shared node. With
+        ''' OptAddToExisting the force adds to W2's own; otherwise W2 keeps the larger of the two at
+        ''' each point.
+        ''' </summary>
+        Public Sub PassWalerAxialLoadToAdjacentWaler(ByRef W As List(Of WaleSegment), ByRef W2 As WaleSegment, ByVal MyN As Integer, ByRef NN As List(Of NODE), ByRef NV As List(Of NODE_VAR), ByRef WP As List(Of WallPerimeter), ByVal OptConsiderWalerEXT As Boolean, Optional ByVal OptAddToExisting As Boolean = True)
+            Dim OnW2Start, ThisAtStart As Boolean
+            Dim d As Double = GetAngleBetweenMatchingWales(W, W2, NN, NV, WP, OptConsiderWalerEXT, OnW2Start, ThisAtStart)
+            If d = 0 Then Exit Sub
+            Dim myLI As Integer = Math.Min(MyN, IsActive.GetUpperBound(0))
+            Dim u1 As Integer = MyWaler.x.GetUpperBound(0)
+            Dim F As Double = Math.Abs(If(ThisAtStart, MyWaler.RES(myLI).PJ(0), MyWaler.RES(myLI).PI(u1)) * Math.Cos(d))
+            W2.AddAxialAtEdge(MyN, OnW2Start, F, OptAddToExisting)
+        End Sub
+
+        ''' <summary>
+        ''' Axial force F entering at the start (the whole waler but PI(0) carries it) or the end
+        ''' (all but PJ of the last point), added or, without OptAdd, kept where larger.
+        ''' </summary>
+        Private Sub AddAxialAtEdge(ByVal MyN As Integer, ByVal AtStart As Boolean, ByVal F As Double, ByVal OptAdd As Boolean)
+            If F = 0 Then Exit Sub
+            Dim u2 As Integer = MyWaler.x.GetUpperBound(0)
+            With MyWaler.RES(MyN)
+                For i As Integer = 0 To u2
+                    If Not (AtStart And i = 0) Then .PI(i) = If(OptAdd, .PI(i) + F, Math.Max(.PI(i), F))
+                    If Not (Not AtStart And i = u2) Then .PJ(i) = If(OptAdd, .PJ(i) + F, Math.Max(.PJ(i), F))
+                Next
+            End With
+        End Sub
+
+        ''' <summary>
+        ''' Re-entrant corners (and ends loaded from a previous waler): this waler's end k bears on
+        ''' waler iWL(k), whose shear at the shared node (its start where WNode(k) = 0, else its
+        ''' end) becomes axial force in this waler, the part along this waler, entering at its start
+        ''' (AtStart(k)) or end.
+        ''' </summary>
+        Public Sub ReAnalyzeEntrantWale(ByVal MyN As Integer, ByVal MyIndex As Integer, ByRef W As List(Of WaleSegment), ByRef iWL As List(Of Integer), ByRef WNode As List(Of Integer), ByRef AtStart As List(Of Boolean), ByRef P3 As Project3D_Deep, ByVal OptConsiderWalerEXT As Boolean)
+            Dim myANG As Double = GetHorizontalAngleRAD(P3.NODES, P3.NODES_VAR, P3.WallPerimeters, False)
+            For k As Integer = 0 To iWL.Count - 1
+                If iWL(k) = MyIndex Then Continue For
+                Dim O As WaleSegment = W(iWL(k))
+                Dim oLI As Integer = Math.Min(MyN, O.IsActive.GetUpperBound(0))
+                Dim V As Double = If(WNode(k) = 0, O.MyWaler.RES(oLI).VJ(0), O.MyWaler.RES(oLI).VI(O.MyWaler.x.GetUpperBound(0)))
+                ' Shear acts normal to the other waler, hence its angle turned by 90 degrees.
+                Dim oANG As Double = O.GetHorizontalAngleRAD(P3.NODES, P3.NODES_VAR, P3.WallPerimeters, False) + Math.PI / 2
+                AddAxialAtEdge(MyN, AtStart(k), Math.Abs(V * Math.Cos(myANG - oANG)), True)
+            Next
+        End Sub
+
+        ''' <summary>
+        ''' Back from a re-entrant corner: the axial force this waler's brace end carries into
+        ''' waler iWL(k) is passed to it, the part along that waler (|cos| of the angle between
+        ''' them), entering at its start (WNode(k) = 0) or end. With OptAddToExisting it adds to that
+        ''' waler's own force, otherwise that waler keeps the larger.
+        ''' </summary>
+        Public Sub RedistributeAxialLoadFromMatchingStrutAtEdge(ByVal MyN As Integer, ByVal MyIndex As Integer, ByRef W As List(Of WaleSegment), ByRef iWL As List(Of Integer), ByRef WNode As List(Of Integer), ByRef AtStart As List(Of Boolean), ByRef P3 As Project3D_Deep, ByVal OptAddToExisting As Boolean)
+            Dim myLI As Integer = Math.Min(MyN, IsActive.GetUpperBound(0))
+            Dim u1 As Integer = MyWaler.x.GetUpperBound(0)
+            Dim myANG As Double = GetHorizontalAngleRAD(P3.NODES, P3.NODES_VAR, P3.WallPerimeters, False)
+            For k As Integer = 0 To iWL.Count - 1
+                If iWL(k) = MyIndex Then Continue For
+                Dim O As WaleSegment = W(iWL(k))
+                Dim F As Double = If(AtStart(k), MyWaler.RES(myLI).PJ(0), MyWaler.RES(myLI).PI(u1))
+                Dim oANG As Double = O.GetHorizontalAngleRAD(P3.NODES, P3.NODES_VAR, P3.WallPerimeters, False)
+                O.AddAxialAtEdge(Math.Min(MyN, O.IsActive.GetUpperBound(0)), WNode(k) = 0, Math.Abs(F * Math.Cos(myANG - oANG)), OptAddToExisting)
+            Next
+        End Sub
+
+        ''' <summary>
         ''' Index in W of the waler active in stage MyN (not this one) that shares this waler's
         ''' start (AtStart) or end node; -1 if none. IsEndToStartMatch is True when the shared node
         ''' is that waler's start.

@@ -9,6 +9,17 @@ Partial Module MOD_Wales3D
             Beam
             Pipe
         End Enum
+        ' WalerSectionType: 0 steel/concrete wale, 1 hydraulic, 2 timber (see SetStartEndAngles and the drawing code).
+        Public Enum WalerType
+            STANDARD = 0
+            HYDRAULIC = 1
+            TIMBER = 2
+        End Enum
+        ' Kind of a standard wale section as SetStartEndAngles reads WaleSection.Type.
+        Public Enum WaleType
+            STANDARD = 0
+            INCLINED = 1
+        End Enum
     End Class
 End Module
 Partial Module MOD_Wales3D

@@ -12,9 +12,9 @@ Partial Module MOD_Walls
     Public Sub HoopCheck_PassStressToCombinedRatios(ByRef W As MOD_WallResults.WallResults, ByRef MyN As Integer, ByRef C As MOD_ConcreteCode.ConcreteCode, ByRef FS As Double, ByRef MyI As ProjectInformation, ByRef MyL As Double, ByRef Wsec As Wall, ByRef Wi As MOD_WallTemplate.WallInstance)
 
 
-        ' Anchored tieback walls get no hoop check, so their stress ratios and report entries stay
+        ' Anchored tieback (soldier pile, type 0) walls get no hoop check, so their stress ratios and report entries stay
         ' untouched.
-        If (Wsec.WallType = WType.ANCHORED_TIEBACK) Then Exit Sub
+        If (Wsec.WallType = WallType.SOLDIERPILE) Then Exit Sub
 
         Dim f As Integer
         Dim T, e As Double

@@ -49,6 +49,22 @@ Partial Module MOD_Walls
         ConcreteSlurry
         Tieback
     End Enum
+    ' The codes Wall.WallType holds (the wall form's choices and Update_WallCapacity_V's cases).
+    Public Enum eWallType
+        Solder_Pile = 0
+        Sheet_Pile = 1
+        Secant_Pile = 2
+        Tangent_Pile = 3
+        Diaphragm = 4
+        SPTC = 5
+        Custom = 6
+        RT_Wall = 7
+        Combined_Sheet_Pile = 8
+        Box_Sheet_Pile = 9
+        Steel_Plate_Or_Timber = 10
+        Vinyl_Sheet_Pile = 11
+        Corrugated_Sheet_Pile = 12
+    End Enum
     Public Enum eWallGeneralType
         MONOLITHIC
         DIAPHRAGM

@@ -201,7 +201,7 @@ Partial Module MOD_WavePressures
             If MyI.UnitSystem = 1 Then xL *= 0.3048
 
             Dim xLIntersect As Double = FindIntersectionFromLeft(st.SurfaceL, SEA_yL)
-            Dim xRIntersect As Double = FindIntersectionFromRight(st.SurfaceR, SEA_yR)
+            Dim xRIntersect As Double = MOD_WavePressures.FindIntersectionFromRight(st.SurfaceR, SEA_yR)
             Dim LeftBerm As Double = FindBreakwaterToe(st.SurfaceL, xLIntersect, True, Math.Max(SEA_yL, SEA_yR), DS, MyN, P3)
             Dim RightBerm As Double = FindBreakwaterToe(st.SurfaceR, xRIntersect, False, Math.Max(SEA_yL, SEA_yR), DS, MyN, P3)
             Dim yBreakwaterToeL As Double = Y_SurfaceGeneral(MyN, LeftBerm, DS, P3)

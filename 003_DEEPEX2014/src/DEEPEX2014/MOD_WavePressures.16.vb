@@ -109,7 +109,7 @@ Partial Module MOD_WavePressures
 
 
             Dim L As Double = FindIntersectionFromLeft(st.SurfaceL, cteLeft)
-            Dim R As Double = FindIntersectionFromRight(st.SurfaceR, ctrRight)
+            Dim R As Double = MOD_WavePressures.FindIntersectionFromRight(st.SurfaceR, ctrRight)
 
 
             Dim bl As Double = FindBreakwaterToe(st.SurfaceL, L, True, Math.Max(cteLeft, ctrRight), DS, MyN, P3) 'Bottom of seaside face
@@ -509,7 +509,7 @@ Partial Module MOD_WavePressures
             If WaveSide <= 0 Then
                 runDownX = FindIntersectionFromLeft(st.SurfaceL, runDownY)
             Else
-                runDownX = FindIntersectionFromRight(st.SurfaceR, runDownY)
+                runDownX = MOD_WavePressures.FindIntersectionFromRight(st.SurfaceR, runDownY)
             End If
 
             'Water depth at the toe

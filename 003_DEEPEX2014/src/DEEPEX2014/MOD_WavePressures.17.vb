@@ -118,7 +118,7 @@ Partial Module MOD_WavePressures
             If WaveSide <= 0 Then
                 X_int = FindIntersectionFromLeft(st.SurfaceL, calculatedElW)
             Else
-                X_int = FindIntersectionFromRight(st.SurfaceR, calculatedElW)
+                X_int = MOD_WavePressures.FindIntersectionFromRight(st.SurfaceR, calculatedElW)
 
             End If
 
@@ -231,7 +231,7 @@ Partial Module MOD_WavePressures
                     profilePoints.Add(New Dpoint() With {.X = intX, .Y = waterLevel})
                 End If
             Else
-                intX = FindIntersectionFromRight(ST.SurfaceR, waterLevel)
+                intX = MOD_WavePressures.FindIntersectionFromRight(ST.SurfaceR, waterLevel)
 
                 Dim lastPointX As Double = profilePoints(profilePoints.Count - 1).X
                 For i As Integer = 0 To ST.SurfaceR.GetUpperBound(0)

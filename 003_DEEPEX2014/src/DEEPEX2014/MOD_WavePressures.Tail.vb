@@ -48,5 +48,20 @@ Partial Module MOD_WavePressures
         Next
         Return -1
     End Function
+    Partial Public Class WaveAnalysisSettings
+        ''' <summary>
+        ''' X where a level targetY first meets a surface line, walking it from the right (its last
+        ''' point), as MOD_WavePressures.FindIntersectionFromRight; NaN when the level meets no segment.
+        ''' </summary>
+        Public Shared Function FindIntersectionFromRight(ByVal surf As List(Of Dpoint), ByVal targetY As Double) As Double
+            For i As Integer = surf.Count - 1 To 1 Step -1
+                Dim A As Dpoint = surf(i), B As Dpoint = surf(i - 1)
+                If (A.Y <= targetY AndAlso B.Y >= targetY) OrElse (A.Y >= targetY AndAlso B.Y <= targetY) Then
+                    Return MOD_WavePressures.FindIntersectionFromRight({B, A}, targetY)
+                End If
+            Next
+            Return Double.NaN
+        End Function
+    End Class
 End Module
 End Namespace

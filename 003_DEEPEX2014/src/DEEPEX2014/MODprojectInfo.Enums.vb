@@ -35,6 +35,12 @@ Partial Module MODprojectInfo
         Public Enum EN_UNIT_SYSTEM
             SI_kN_m_Pa = 2
         End Enum
+        ' True in the English (US) unit system, code 1 (UnitConvert(0)).
+        Public ReadOnly Property UseEnglish As Boolean
+            Get
+                Return UnitSystem = UNITS.English
+            End Get
+        End Property
     End Structure
 End Module
 Partial Module MODprojectInfo

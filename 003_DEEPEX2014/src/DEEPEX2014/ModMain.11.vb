@@ -33,6 +33,7 @@ Partial Module ModMain
 	Public Structure SoilSpring
 		Dim Z As Double
 		Dim IsActive() As Boolean
+		Dim IsExcavated() As Boolean
 		Dim Index As Integer
 		Dim DIR As Double
 		Dim SoilType() As Integer

@@ -268,7 +268,7 @@ Partial Module ModMain
                 ' For clay with UseClaySVEslope, c is replaced by the computed undrained strength,
                 ' unless stage MyN of wall 0 says Su is given.
                 If TMPsoil.SoilType = 1 And TMPsoil.UseClaySVEslope = True Then
-                    If DS.Staging(0).S(MyN).UndrainedAnalysis <> clsGeo.enumUndrainedAnalysis.Su_Given Then
+                    If DS.Staging(0).S(MyN).UndrainedAnalysis <> enumUndrainedAnalysis.Su_Given Then
                         'Modified to use many sections
                         Dim tempN As Integer = Min(MyN, DS.SlopeSR.GetUpperBound(0))
                         Dim tempWidx As Integer = DS.GetWallIndexAtX(X)
@@ -284,7 +284,7 @@ Partial Module ModMain
                 SoilZone.AdjustBoringForZones(MyB_A, MyN, X, MySoils, DS.SoilZones)   'we should remind that the so called soilzones are the reference soil levels because it may happen that a soil is not present at all in the boring
                 TMPsoil = SoilAt_XYZ_BASE(MyN, X, Z, DS, MyB_A, MySoils, tempUserCode, UseRadians, UseSlopeCodeB, ForceNailMassParametersB, P3, ShearAngleRad)
                 If TMPsoil.SoilType = 1 And TMPsoil.UseClaySVEslope = True Then
-                    If DS.Staging(0).S(MyN).UndrainedAnalysis <> clsGeo.enumUndrainedAnalysis.Su_Given Then
+                    If DS.Staging(0).S(MyN).UndrainedAnalysis <> enumUndrainedAnalysis.Su_Given Then
                         'Modified to use many sections
                         Dim tempN As Integer = Min(MyN, DS.SlopeSR.GetUpperBound(0))
                         Dim tempWidx As Integer = DS.GetWallIndexAtX(X)
@@ -299,7 +299,7 @@ Partial Module ModMain
             If DS.SoilZones.Count > 0 Then SoilZone.AdjustBoringForZones(MyB_A, MyN, X, MySoils, DS.SoilZones)
             TMPsoil = SoilAt_XYZ_BASE(MyN, X, Z, DS, MyB_A, MySoils, tempUserCode, UseRadians, UseSlopeCodeB, ForceNailMassParametersB, P3, ShearAngleRad)
             If TMPsoil.SoilType = 1 And TMPsoil.UseClaySVEslope = True Then
-                If DS.Staging(0).S(MyN).UndrainedAnalysis <> clsGeo.enumUndrainedAnalysis.Su_Given Then
+                If DS.Staging(0).S(MyN).UndrainedAnalysis <> enumUndrainedAnalysis.Su_Given Then
                     'Modified to use many sections
                     Dim tempN As Integer = Min(MyN, DS.SlopeSR.GetUpperBound(0))
                     Dim tempWidx As Integer = DS.GetWallIndexAtX(X)
@@ -329,7 +329,7 @@ Partial Module ModMain
             If DS.SoilZones.Count = 0 Then  'We will assume for the time being that the suPost is not in a soilzone while the rest is
                 TMPsoil = SoilAt_XYZ_BASE(MyN, X, Z, MyST, MyB, MyW, MySoils, tempUserCode, UseRadians, UseSlopeCodeB, DS.SlopeSR(didx), DS, P3, ShearAngleRad) 'z=0
                 If TMPsoil.SoilType = 1 And TMPsoil.UseClaySVEslope = True Then
-                    If MyST.UndrainedAnalysis <> clsGeo.enumUndrainedAnalysis.Su_Given Then _
+                    If MyST.UndrainedAnalysis <> enumUndrainedAnalysis.Su_Given Then _
                         TMPsoil.c = SoilSuAt_XYZ(MyN, X, Z, MyST, MyB, MySoils, tempUserCode, True, UseSlopeCodeB, DS.SlopeSR(didx), TMPsoil, DS, Slabs, P3)
                 End If
             Else    'different strategy in this case
@@ -338,7 +338,7 @@ Partial Module ModMain
                 SoilZone.AdjustBoringForZones(MyB_A, MyN, X, MySoils, DS.SoilZones)   'we should remind that the so called soilzones are the reference soil levels because it may happen that a soil is not present at all in the boring
                 TMPsoil = SoilAt_XYZ_BASE(MyN, X, Z, MyST, MyB_A, MyW, MySoils, tempUserCode, UseRadians, UseSlopeCodeB, DS.SlopeSR(didx), DS, P3, ShearAngleRad) 'z=0
                 If TMPsoil.SoilType = 1 And TMPsoil.UseClaySVEslope = True Then
-                    If MyST.UndrainedAnalysis <> clsGeo.enumUndrainedAnalysis.Su_Given Then _
+                    If MyST.UndrainedAnalysis <> enumUndrainedAnalysis.Su_Given Then _
                         TMPsoil.c = SoilSuAt_XYZ(MyN, X, Z, MyST, MyB_A, MySoils, tempUserCode, True, UseSlopeCodeB, DS.SlopeSR(didx), TMPsoil, DS, Slabs, P3)
                 End If
             End If
@@ -348,7 +348,7 @@ Partial Module ModMain
             If DS.SoilZones.Count > 0 Then SoilZone.AdjustBoringForZones(MyB_A, MyN, X, MySoils, DS.SoilZones)
             TMPsoil = SoilAt_XYZ_BASE(MyN, X, Z, MyST, MyB_A, MyW, MySoils, tempUserCode, UseRadians, UseSlopeCodeB, DS.SlopeSR(didx), DS, P3, ShearAngleRad) 'z=0
             If TMPsoil.SoilType = 1 And TMPsoil.UseClaySVEslope = True Then
-                If MyST.UndrainedAnalysis <> clsGeo.enumUndrainedAnalysis.Su_Given Then _
+                If MyST.UndrainedAnalysis <> enumUndrainedAnalysis.Su_Given Then _
                     TMPsoil.c = SoilSuAt_XYZ(MyN, X, Z, MyST, MyB_A, MySoils, tempUserCode, True, UseSlopeCodeB, DS.SlopeSR(didx), TMPsoil, DS, Slabs, P3)
             End If
         End If

@@ -455,6 +455,15 @@ Partial Public Module ModMain
         Next i
     End Sub
 
+    ''' <summary>
+    ''' Replaces the plates with the default catalogue (18 square plates) in the project's unit
+    ''' system; OptSetTags gives each plate a tag from the next free plate index.
+    ''' </summary>
+    Public Sub CreateDefaultBearingPlates(ByRef MyI As ProjectInformation, ByVal OptSetTags As Boolean, ByRef BP As List(Of MOD_SlopeStabl.BearingPlate))
+        Dim Maker As New MOD_SlopeStabl.BearingPlate(False)
+        Maker.SetDefault(BP, MyI.UnitSystem, OptSetTags)
+    End Sub
+
     Public Sub SetDefaultSlabs(ByRef MyI As ProjectInformation, ByRef Slabs() As ConcreteSection, ByRef P3 As Project3D_Deep)
         ReDim Preserve Slabs(2)
         For i As Integer = 0 To 2

@@ -124,7 +124,8 @@ Partial Module MOD_PileCapResults
         Public Cap_RULT_TENS As Double
         Public FreactionCompMax As Double
         Public FreactionTensMax As Double
-
+        ' True once an active stage has seeded the design capacities above (SetPileCapOverallAxialCapacity).
+        Public SetRDESCOMP As Boolean
 
     End Class
     Partial Public Class PileCapMeshResults

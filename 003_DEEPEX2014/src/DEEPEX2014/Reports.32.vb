@@ -460,6 +460,40 @@ Partial Module Reports
             Return Nothing
         End Function
         ''' <summary>
+        ''' Puts into report the wall equations at stage MyN: those of the point where the moment
+        ''' check governs, then those of the point where the shear check governs (as for wale segments).
+        ''' </summary>
+        Public Shared Function Wall_InsertEquations(ByRef MyN As Integer, ByRef W As WallResults, ByRef DS As DesignSection, ByRef Winst As WallInstance) As DevExpress.XtraReports.UI.XtraReport
+            Dim report As New XtraReportBuilder
+            Try
+                Dim R As WallBeamResults = W.RES
+                Dim iM As Integer = 0, iV As Integer = 0
+                For i As Integer = 0 To R.Nd
+                    If R.DoNotUseBaseWall(i, MyN) Then Continue For
+                    If R.StressCheckM(i, MyN) > R.StressCheckM(iM, MyN) Then iM = i
+                    If R.StressCheckV(i, MyN) > R.StressCheckV(iV, MyN) Then iV = i
+                Next
+                report.addSpace(SECTION_TITLE_LEFT)
+                Dim momentLabel As XRLabel = report.addLine(SECTION_TITLE_LEFT, "Equations for wall " & Winst.Name & " (moment check), stage: " & MyN & ", El. " & Math.Round(R.EL(iM), 3), SECTION_TEXT_FONT)
+                momentLabel.Borders = BorderSide.Bottom
+                momentLabel.BorderWidth = 2
+                momentLabel.Width = 600
+                report.addSubreport(0, InsertXMLresults(R.MyXML(iM, MyN)))
+
+                Dim shearLabel As XRLabel = report.addLine(SECTION_TITLE_LEFT, "Equations for wall " & Winst.Name & " (shear check), stage: " & MyN & ", El. " & Math.Round(R.EL(iV), 3), SECTION_TEXT_FONT)
+                shearLabel.Borders = BorderSide.Bottom
+                shearLabel.BorderWidth = 2
+                shearLabel.Width = 600
+                report.addSubreport(0, InsertXMLresults(R.MyXML(iV, MyN)))
+                Return report.getReport
+
+            Catch ex As Exception
+
+            End Try
+
+            Return Nothing
+        End Function
+        ''' <summary>
         ''' Puts into report Wale  equations for all wall segmentss at stage MyN (N is used in math symbols)
         ''' </summary>
         ''' <param name="MyN"></param>

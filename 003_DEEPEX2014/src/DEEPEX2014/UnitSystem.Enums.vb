@@ -6,6 +6,7 @@ Namespace DEEPEX2014
         SI = 2
     End Enum
     Public Enum UNIT_SYSTEM
+        Graphic = 0 ' below every real unit system code: drawing (graphic) units
         UNIT_US = 1
         UNIT_SI = 2
         SI = 2

@@ -193,6 +193,49 @@ Class GraphicsPerformer
         section.DrawSection(illustration, graphics)
 
     End Sub
+    ''' <summary>
+    ''' Cross-section of a non-helical pile at position (a fraction of the length set by
+    ''' addLandIndex, from the top): the section of the segment there, tapered by how far into the
+    ''' segment the point lies.
+    ''' </summary>
+    Public Sub DrawSectionPlotNH(ByRef illustration As PictureBox, ByRef graphics As Graphics, ByVal position As Single,
+                                 ByRef pile As Object, ByRef NHsections As List(Of Object))
+        Dim lpos As Single = position * Lpile
+        Dim k = Lindex(lpos)
+        If k Is Nothing Then
+            DrawEmpty(illustration, graphics)
+            Exit Sub
+        End If
+        Dim seg As Lsection = Li(k)
+        Dim percentage As Single = If(seg.dL > 0, (lpos - seg.Li) / seg.dL, 1)
+        NHsections(seg.NonHelicalIndex).DrawSection(illustration, graphics, percentage, seg.PreviousSection, seg.IsTampered)
+    End Sub
+
+    ''' <summary>
+    ''' Side view of a non-helical pile: every segment of L drawn as a band into one buffer, with
+    ''' the section marker at position. As in DrawSidePlot, 80% of the height spans the length and,
+    ''' with scaletofit, the widest section fills a quarter of the width.
+    ''' </summary>
+    Public Sub DrawSidePlotNH(ByRef pile As Object, ByRef illustration As PictureBox, ByRef graphics As Graphics, ByRef L As List(Of Lsection),
+                              ByVal position As Single, ByRef NHsections As List(Of Object), ByVal scaletofit As Boolean)
+        Dim Lall As Single = 0
+        Dim Dmax As Single = 0
+        For Each seg As Lsection In L
+            Lall = Lall + seg.dL
+            Dmax = Math.Max(Dmax, CSng(NHsections(seg.NonHelicalIndex).getD(1, seg.PreviousSection, seg.IsTampered)))
+        Next
+        Dim drawscaley As Single = 0.8 * illustration.Height / Lall
+        Dim drawscalex As Single = drawscaley
+        If scaletofit And Dmax > 0 Then drawscalex = 0.25 * illustration.Width / (Dmax * Project3D.GeneralInfo.ConvDX)
+
+        Dim buffer As BufferedGraphics = BufferedGraphicsManager.Current.Allocate(illustration.CreateGraphics, illustration.DisplayRectangle)
+        buffer.Graphics.Clear(illustration.BackColor)
+        For Each seg As Lsection In L
+            NHsections(seg.NonHelicalIndex).DrawSide(illustration, graphics, buffer, Lall, seg.dL, seg.Li, drawscalex, drawscaley, position, seg.IsTampered, seg.PreviousSection)
+        Next
+        buffer.Render(graphics)
+        buffer.Dispose()
+    End Sub
     Public Sub DrawEmpty(ByRef illustration As PictureBox, ByRef graphics As Graphics)
         graphics.Clear(illustration.BackColor)
     End Sub

@@ -538,7 +538,7 @@ Partial Module MOD_WavePressures
             ' For unit system 1 the D50 scale factor is multiplied by 0.3048.
             If MyI.UnitSystem = 1 Then MaxStepD = MaxStepD * 0.3048
             Dim wlLeftX = FindIntersectionFromLeft(st.SurfaceL, ELWL)
-            Dim wlRightX = FindIntersectionFromRight(st.SurfaceR, ELWR)
+            Dim wlRightX = MOD_WavePressures.FindIntersectionFromRight(st.SurfaceR, ELWR)
             Dim BWLeftX As Double = FindBreakwaterToe(st.SurfaceL, wlLeftX, True, Math.Max(ELWL, ELWR), DS, MyN, P3)
             Dim BWRightX As Double = FindBreakwaterToe(st.SurfaceR, wlRightX, False, Math.Max(ELWL, ELWR), DS, MyN, P3)
             If MyXML IsNot Nothing Then
@@ -717,7 +717,7 @@ Partial Module MOD_WavePressures
             ' This function uses the waterline intersections and breakwater surface profile
             ' to calculate the area using trapezoidal integration
             Dim Wline_L As Double = FindIntersectionFromLeft(ST.SurfaceL, ELWL)
-            Dim Wline_R As Double = FindIntersectionFromRight(ST.SurfaceR, ELWR)
+            Dim Wline_R As Double = MOD_WavePressures.FindIntersectionFromRight(ST.SurfaceR, ELWR)
             Dim Xtoe_L As Double = FindBreakwaterToe(ST.SurfaceL, Wline_L, True, Math.Max(ELWL, ELWR), DS, MyN, P3)
             Dim Xtoe_R As Double = FindBreakwaterToe(ST.SurfaceR, Wline_R, False, Math.Max(ELWL, ELWR), DS, MyN, P3)
             Dim yiL As Double = Y_SurfaceGeneral(MyN, Xtoe_L, DS, P3)

@@ -115,7 +115,7 @@ Public Class classDrawingUI
             Next
             ' Cutting 3 characters drops the trailing comma and the two-character newline from the
             ' last vertex line.
-            outText = Strings.Left(outText, outText.Length - 3) & System.Environment.NewLine & "                }" & System.Environment.NewLine & System.Environment.NewLine
+            outText = Microsoft.VisualBasic.Left(outText, outText.Length - 3) & System.Environment.NewLine & "                }" & System.Environment.NewLine & System.Environment.NewLine
 
           Next
           Clipboard.SetText(outText)

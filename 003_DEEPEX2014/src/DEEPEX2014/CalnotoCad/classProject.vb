@@ -15,7 +15,7 @@ Public Class classProject
 
         name = _name
         Dim v As New sViewport("exportViewport")
-        v.color = Autodesk.AutoCAD.Colors.ColorTableIndicesCAD.DarkCyan
+        v.color = eCADColors.DarkCyan
         v.displayFilled = True
         addViewport(v)
 
@@ -431,7 +431,7 @@ Public Class classProject
                     End If
 
 
-                    vp.color = Autodesk.AutoCAD.Colors.ColorTableIndicesCAD.DarkCyan
+                    vp.color = eCADColors.DarkCyan
                     vp.displayFilled = True
                     vp.exportableAsLayout = True
                     vp.displayName = True
@@ -464,7 +464,7 @@ Public Class classProject
                                                         vspace * viewportRow + baseTop - (-vspace - viewHeight) / 2, 0), _
                                                         hspace, -vspace)
 
-                vp.color = Autodesk.AutoCAD.Colors.ColorTableIndicesCAD.DarkCyan
+                vp.color = eCADColors.DarkCyan
                 vp.displayFilled = True
                 vp.exportableAsLayout = True
                 vp.displayName = True

@@ -4,6 +4,7 @@ Public Enum eCADColors
     yellow = 2
     green = 3
     cyan = 4
+    DarkCyan = 136 ' hue 180, half brightness: about (0, 128, 128)
     Lightgray = 9
 End Enum
 End Namespace

@@ -28,6 +28,11 @@ Public Class templateSettings
     ''' </summary>
     Public Property creationUnits As Integer
 
+    ''' <summary>creationUnits of a metric template (sizes in mm), as classProject reads it</summary>
+    Public Const VALUE_UNITS_METRIC As Integer = 0
+    ''' <summary>creationUnits of an imperial template (sizes in inches)</summary>
+    Public Const VALUE_UNITS_IMPERIAL As Integer = 1
+
 
     ''' <summary>
     ''' type of template placement TEMPLATE_TYPE_ONLEFTSIDE=0, TEMPLATE_TYPE_ONRIGHTSIDE=1, TEMPLATE_TYPE_FULL=2
