@@ -16,6 +16,10 @@ namespace DeepExLink
         public List<WaleSectionDx> WaleSectionList { get; set; } = new List<WaleSectionDx>();
         public List<SurfaceDx> SurfaceList { get; set; } = new List<SurfaceDx>();
         public List<NodeDx> NodeList { get; set; } = new List<NodeDx>();
+        public List<SurfaceSectionDx> SurfaceSectionList { get; set; } = new List<SurfaceSectionDx>();
+        /// <summary>The project's plan extents (lower and upper corner).</summary>
+        public ProjectExtendsDx ProjectExtends { get; set; } = new ProjectExtendsDx();
+        public GlobalSettingsDx GlobalSettings { get; set; } = new GlobalSettingsDx();
 
         private static void AddOrReplace<T>(List<T> list, T item) where T : DeepExEntity
         {
@@ -31,6 +35,8 @@ namespace DeepExLink
         public void UpdateBeamSection(BeamSectionDx s) { AddOrReplace(BeamSectionList, s); }
         public void AddSurface(SurfaceDx s) { SurfaceList.Add(s); }
         public void AddNode(NodeDx n) { NodeList.Add(n); }
+        /// <summary>Adds the surface section, or replaces the one of the same tag.</summary>
+        public void AddSurfaceSection(SurfaceSectionDx s) { AddOrReplace(SurfaceSectionList, s); }
 
         public void ClearWallDefinitions()
         {
@@ -54,5 +60,18 @@ namespace DeepExLink
         public HydraulicSectionDx GetHydraulicSectionByTag(string tag) { return HydraulicSectionList.FirstOrDefault(x => x.Tag == tag); }
         public WaleSectionDx GetWaleSectionByTag(string tag) { return WaleSectionList.FirstOrDefault(x => x.Tag == tag); }
         public NodeDx GetNodeByTag(string tag) { return NodeList.FirstOrDefault(x => x.Tag == tag); }
+    }
+
+    /// <summary>Lower (ExtendsMin) and upper (ExtendsMax) corners of the project's extents.</summary>
+    public class ProjectExtendsDx
+    {
+        public Vertex ExtendsMin { get; set; } = new Vertex();
+        public Vertex ExtendsMax { get; set; } = new Vertex();
+    }
+
+    /// <summary>Settings that hold for the whole project: the program's unit system code.</summary>
+    public class GlobalSettingsDx
+    {
+        public int UnitSystem { get; set; }
     }
 }

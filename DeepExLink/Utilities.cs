@@ -81,6 +81,13 @@ namespace DeepExLink.Utilities
             catch (Exception) { return default(T); }
         }
 
+        /// <summary>True where the two objects write the same XML (both Nothing counts as equal).</summary>
+        public static bool CompareThroughSerialization<T>(T a, T b)
+        {
+            if (a == null || b == null) return a == null && b == null;
+            return ExportToSingleLineXmlString(a) == ExportToSingleLineXmlString(b);
+        }
+
         /// <summary>A deep copy, through XML.</summary>
         public static T CloneThroughSerialization<T>(T value)
         {

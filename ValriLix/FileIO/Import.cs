@@ -26,6 +26,34 @@ namespace ValriLix.FileIO
             return pts;
         }
 
+        /// <summary>
+        /// Monitoring readings of a csv file, one a line in the order the import grid shows them:
+        /// "id, control point, date, easting, northing, elevation", or "id, easting, northing,
+        /// elevation" (control point and date are then assigned in the form). Fields split by
+        /// commas or semicolons; lines whose coordinates don't read (a header) are skipped.
+        /// Nothing where the file can't be read.
+        /// </summary>
+        public static List<sMonitoringPointRaw> ImportMonitoringCoordFile(string fileName)
+        {
+            string[] lines;
+            try { lines = File.ReadAllLines(fileName); }
+            catch (IOException) { return null; }
+            var pts = new List<sMonitoringPointRaw>();
+            foreach (string line in lines)
+            {
+                string[] f = line.Split(new[] { ',', ';' });
+                for (int i = 0; i < f.Length; i++) f[i] = f[i].Trim().Trim('"');
+                if (f.Length < 4) continue;
+                int c = f.Length >= 6 ? 3 : 1;
+                double x, y, z;
+                if (!Num(f[c], out x) || !Num(f[c + 1], out y) || !Num(f[c + 2], out z)) continue;
+                var p = new sMonitoringPointRaw { x = x, y = y, z = z, Name = f[0] };
+                if (c == 3) { p.MeasurementSet = f[1]; p.TimeStamp = f[2]; }
+                pts.Add(p);
+            }
+            return pts;
+        }
+
         private static bool Num(string s, out double v)
         {
             return double.TryParse(s, NumberStyles.Float, CultureInfo.InvariantCulture, out v);

@@ -22,6 +22,8 @@ namespace Elegant.Ui
         public Size Size { get; set; } = new Size(100, 100);
         public PopupPlacementMode PlacementMode { get; set; }
         public bool KeepPopupsWithOffsetPlacementWithinPlacementArea { get; set; }
+        /// <summary>Shift of the popup from the place it opens at.</summary>
+        public Size PlacementOffset { get; set; }
         public bool IsOpen => drop != null && drop.Visible;
         public bool Visible { get => IsOpen; set { if (!value) Hide(); } }
 
@@ -39,6 +41,7 @@ namespace Elegant.Ui
             var host = new WF.ToolStripControlHost(content) { Margin = WF.Padding.Empty, Padding = WF.Padding.Empty, AutoSize = false, Size = content.Size };
             drop.Items.Add(host);
             drop.Closed += (s, e) => OnClosed();
+            location += PlacementOffset;
             if (owner != null) drop.Show(owner, location); else drop.Show(location);
         }
         public void Show(Point screenLocation) => Show(null, screenLocation);

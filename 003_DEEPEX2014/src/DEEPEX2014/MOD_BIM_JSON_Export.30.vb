@@ -281,7 +281,7 @@ Partial Module MOD_BIM_JSON_Export
                 Case XSectionType.IPE, XSectionType.HEB, XSectionType.IPN, XSectionType.S90, XSectionType.GENERIC
                     ' Create strut support element as well steel H beam
                     Dim struct3D As New Strut3DD()
-                    struct3D.StrutSectionType = StrutSectionType.HSECTION
+                    struct3D.StrutSectionType = eStrutSectionType.DeepEX_Standard
                     struct3D.SP_Index = supportElement.MySupport.Index
                     struct3D.Tag = supportElement.Tag
 
@@ -291,7 +291,7 @@ Partial Module MOD_BIM_JSON_Export
                 Case XSectionType.TUBE, XSectionType.JPE
                     ' Create strut support element as steel Tube/Jpe beam
                     Dim struct3D As New Strut3DD()
-                    struct3D.StrutSectionType = StrutSectionType.HSECTION
+                    struct3D.StrutSectionType = eStrutSectionType.DeepEX_Standard
                     struct3D.SP_Index = supportElement.MySupport.Index
                     struct3D.Tag = supportElement.Tag
 
@@ -301,7 +301,7 @@ Partial Module MOD_BIM_JSON_Export
                 Case Else
                     ' Create strut support element as generic prismatic element or a box.
                     Dim struct3D As New Strut3DD()
-                    struct3D.StrutSectionType = StrutSectionType.HSECTION
+                    struct3D.StrutSectionType = eStrutSectionType.DeepEX_Standard
                     struct3D.SP_Index = supportElement.MySupport.Index
                     struct3D.Tag = supportElement.Tag
                     Dim ExportToProcess As String = ExportSteelStrut3D_WithCuts_CachedProfile(struct3D, strutBM, startNode, endNode, P3, entityId, contextId, storeyPlacementId, supportElementId, startOrientation, endOrientation, hasStartVisual, hasEndVisual)

@@ -76,6 +76,26 @@ Partial Module MOD_BoreholeLogTemplate
         ''' The scale is fixed at 0 to 100 with AutoScale off. A major step of 10 gives 10 major
         ''' intervals, and a minor step of 5 gives 20 minor ones.
         ''' </summary>
+        ''' <summary>
+        ''' SPT blow counts from the samples (N per foot, or per 30 cm), on a fixed 0 to 100 scale
+        ''' like the percentage graphs.
+        ''' </summary>
+        Public Sub AddSPTgraphToColumn(ByRef c As BoreholeColumn)
+            Dim a As New BoreholeColumnAxisSetting()
+            a.Type = 2 'samples
+            a.SubType = BoreholeColumn.SubType_SAMPLE_NSPT
+            a.AutoScale = False
+            a.ValMax = 100
+            a.ValMin = 0
+            a.MajorStep = 10
+            a.MinorStep = 5
+            a.MarkerStyle = 5
+            a.MarkerSize = 10
+            a.ShowValue = False
+            a.HeaderTitle = "SPT N"
+            c.Axes.Add(a)
+        End Sub
+
         Public Sub AddAtterbergLimitsGraphToColumn(ByRef c As BoreholeColumn)
             Dim a As New BoreholeColumnAxisSetting()
             ' The axis is appended to the column passed in, so calling this twice adds two

@@ -471,6 +471,74 @@ Partial Module MOD_COST
     End Sub
 
     ''' <summary>
+    ''' Writes C as the general cost text read back field by field by Open_Default_GeneralCost and
+    ''' GeneneralCost_From_String: 37 rows of six fields split by DIVS, then the unit system row
+    ''' and (from version 11.04) the strut and top-down factors. Fields that hold no value take the
+    ''' label at the same place in the table file FileLocation, or stay empty without it.
+    ''' </summary>
+    Sub Default_GeneralCost_To_String(ByRef C As COST, ByVal FileLocation As String, ByRef str As String, ByRef MyI As Integer, ByRef DIVS As String, ByVal MyVersion As Double, ByRef P3 As Project3D_Deep)
+        Dim V As Object(,) = {
+            {C.CUR.DES, C.CUR.CONV, Nothing, MyI, Nothing, Nothing},
+            {Nothing, Nothing, C.C_WALL.SP_INST(0), C.C_WALL.SP_ST_D, Nothing, Nothing},
+            {Nothing, Nothing, C.C_WALL.SP_INST(1), Nothing, Nothing, Nothing},
+            {Nothing, C.C_WALL.SHP_MAT(0), C.C_WALL.SHP_INST(0), C.C_WALL.SHP_ST_D, Nothing, Nothing},
+            {Nothing, C.C_WALL.SHP_MAT(1), C.C_WALL.SHP_INST(1), Nothing, Nothing, Nothing},
+            {Nothing, Nothing, C.C_WALL.SCP_INST(0), C.C_WALL.SCP_ST_D, Nothing, Nothing},
+            {Nothing, Nothing, C.C_WALL.SCP_INST(1), Nothing, Nothing, Nothing},
+            {Nothing, Nothing, C.C_WALL.SW_Trench_SOIL, C.C_WALL.SW_ST_D, Nothing, Nothing},
+            {Nothing, Nothing, C.C_WALL.SW_Trench_ROCK, Nothing, Nothing, Nothing},
+            {Nothing, C.C_TB.grout_MAT, C.C_TB.grout_INST, Nothing, Nothing, Nothing},
+            {Nothing, Nothing, C.C_TB.RC(1), C.C_TB.ST_D, Nothing, Nothing},
+            {Nothing, Nothing, C.C_TB.RC(0), Nothing, Nothing, Nothing},
+            {Nothing, Nothing, C.C_TB.RC(2), Nothing, Nothing, Nothing},
+            {Nothing, Nothing, C.C_TB.SC(0), C.C_TB.ST_D, Nothing, Nothing},
+            {Nothing, Nothing, C.C_TB.SC(1), Nothing, Nothing, Nothing},
+            {Nothing, Nothing, C.C_TB.SC(2), Nothing, Nothing, Nothing},
+            {Nothing, C.C_TB.Strand_MAT(0), Nothing, Nothing, Nothing, Nothing},
+            {Nothing, C.C_TB.Strand_MAT(1), Nothing, Nothing, Nothing, Nothing},
+            {Nothing, C.C_TB.Strand_MAT(2), Nothing, Nothing, Nothing, Nothing},
+            {Nothing, C.C_TB.Strand_MAT(3), Nothing, Nothing, Nothing, Nothing},
+            {Nothing, C.C_STR.Steel_C_36, C.C_STR.INST, Nothing, Nothing, Nothing},
+            {Nothing, C.C_STR.Steel_C_50, C.C_STR.INST, Nothing, Nothing, Nothing},
+            {Nothing, C.C_SLB.C_MAT, C.C_SLB.C_INST, Nothing, Nothing, Nothing},
+            {Nothing, C.C_SLB.R_MAT, C.C_SLB.R_INST, Nothing, Nothing, Nothing},
+            {Nothing, Nothing, Nothing, Nothing, Nothing, Nothing},
+            {Nothing, C.C_WALE.Cost_MAT_36, C.C_WALE.INST, Nothing, Nothing, Nothing},
+            {Nothing, C.C_WALE.Cost_MAT_50, Nothing, Nothing, Nothing, Nothing},
+            {Nothing, C.C_EXC.B_M, C.C_EXC.B_L, Nothing, Nothing, Nothing},
+            {Nothing, C.C_EXC.C_M, C.C_EXC.C_L, Nothing, Nothing, Nothing},
+            {Nothing, Nothing, C.C_EXC.S_L, C.C_EXC.ST_D, Nothing, Nothing},
+            {Nothing, Nothing, C.C_EXC.R_L, Nothing, Nothing, Nothing},
+            {Nothing, Nothing, C.C_EXC.H_E, Nothing, Nothing, Nothing},
+            {Nothing, C.C_WTR.Wells_MAT, C.C_WTR.Wells_INST, C.C_WTR.Wells_ST_D, Nothing, Nothing},
+            {Nothing, Nothing, C.C_WTR.Pumps_INST, Nothing, Nothing, Nothing},
+            {Nothing, C.C_WALL.SP_Lagging_M, C.C_WALL.SP_Lagging_I, Nothing, Nothing, Nothing},
+            {Nothing, C.C_WALL.SW_Tremie_MAT, C.C_WALL.SW_Tremie_INST, Nothing, Nothing, Nothing},
+            {Nothing, Nothing, C.C_TB.Header, Nothing, Nothing, Nothing}}
+        Dim Labels() As String = Nothing
+        Try
+            If System.IO.File.Exists(FileLocation) Then Labels = System.IO.File.ReadAllLines(FileLocation)
+        Catch ex As Exception
+        End Try
+        Dim sb As New System.Text.StringBuilder
+        For r As Integer = 0 To V.GetUpperBound(0)
+            Dim LabelRow() As String = Nothing
+            If Labels IsNot Nothing AndAlso r < Labels.Length Then LabelRow = Labels(r).Split("~"c)
+            For f As Integer = 0 To V.GetUpperBound(1)
+                If V(r, f) IsNot Nothing Then
+                    sb.Append(CStr(V(r, f)))
+                ElseIf LabelRow IsNot Nothing AndAlso f < LabelRow.Length Then
+                    sb.Append(LabelRow(f))
+                End If
+                If f < V.GetUpperBound(1) Then sb.Append(DIVS) Else sb.Append(vbCrLf)
+            Next
+        Next
+        sb.Append(CStr(C.UnitSystem) & vbCrLf)
+        If MyVersion >= 11.04 Then sb.Append(CStr(C.C_EXC.F_Struts) & DIVS & CStr(C.C_EXC.F_TopDown) & vbCrLf)
+        str = sb.ToString
+    End Sub
+
+    ''' <summary>
     ''' Turns C into the general cost text and writes it to FileLocation2. OpenMode.Output creates
     ''' or truncates the file. Any open or write error is swallowed, so the caller gets no sign that
     ''' the file was not saved. File number 249 must not be open elsewhere when this runs.

@@ -133,6 +133,20 @@ Partial Module MOD_Concrete
         Mn_Conc_Rect = PHI_M * Mn1
 
     End Function
+    ' ConcreteSection.Type codes by shape, as the slab weight and shear checks name them: the four
+    ' flanged (T-beam) shapes 1, 2, 3, 6 and the round ones (4 circular, 7 tube, 8 octagonal),
+    ' whose width is their diameter.
+    Private Enum CrossSection
+        Rectangular = ConcreteSection.Section_Type_Rectangular
+        Tee = ConcreteSection.Section_Type_T_beam
+        Channel = ConcreteSection.Section_Type_Reversed_T_beam
+        Ell = ConcreteSection.Section_Type_G_beam
+        Cee = ConcreteSection.Section_Type_Reversed_G_beam
+        Circular = ConcreteSection.Section_Type_Circular
+        CircularHomo = ConcreteSection.Section_Type_CircularHollow
+        CircularSpiral = ConcreteSection.Section_Type_Octagon
+    End Enum
+
     Public Function W_Slab(ByRef S As ConcreteSection, ByVal MyU As Integer, ByRef MyI As ProjectInformation, ByRef g As Double) As Double
 
         Dim gConv, AREA, c As Double

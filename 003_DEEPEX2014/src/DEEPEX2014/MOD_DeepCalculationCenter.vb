@@ -56,8 +56,9 @@ Module MOD_DeepCalculationCenter
         ''' Lowers the wall tip until toe FS, pile compression and hydraulic checks pass. Returns
         ''' False if the iteration limit or the minimum tip elevation is reached first.
         ''' </summary>
-        Private Function Optimize_ToeEmbedment_NoSupports(ByRef MyN As Integer, ByRef MyW As WallResults, ByRef ST As List(Of Stage), ByRef GWT As GroundWater, ByRef MyB As Boring, ByRef MyR As DEEP_Redesign, ByVal MyI As ProjectInformation, ByVal Windex As Integer, ByRef MySoils As List(Of SOIL), ByRef tempUserCode As General_SoilCode, ByRef DS As DesignSection, ByRef TXT_Up As TextBox, ByVal ImpactFromWindex1 As Integer, ByVal DSindex As Integer, ByRef UseCustomLineMode As Boolean, ByRef TXT_MSG As TextBox, ByRef PBAR As ProgressBar, ByRef PBARBASE As Integer, ByRef MyFRM As FormMainNew, ByRef MyScratch As ScratchWriter, ByRef P3 As Project3D_Deep) As Boolean
+        Private Function Optimize_ToeEmbedment_NoSupports(ByRef MyN As Integer, ByRef MyW As WallResults, ByRef ST As List(Of Stage), ByRef GWT As GroundWater, ByRef MyB As Boring, ByRef MyR As DEEP_Redesign, ByVal MyI As ProjectInformation, ByVal Windex As Integer, ByRef MySoils As List(Of SOIL), ByRef tempUserCode As General_SoilCode, ByRef DS As DesignSection, ByRef TXT_Up As TextBox, ByVal ImpactFromWindex1 As Integer, ByVal DSindex As Integer, ByRef UseCustomLineMode As Boolean, ByRef TXT_MSG As TextBox, ByRef PBAR As ProgressBar, ByRef PBARBASE As Integer, ByRef MyFRM As FormMainNew, ByRef MyScratch As ScratchWriter, ByRef P3 As Project3D_Deep, Optional ByVal RequiredToeFS As Double = -1) As Boolean
             Dim Its, MyEL, Test As Double
+            If RequiredToeFS < 0 Then RequiredToeFS = MyR.Toe_FS_Cantilever
             Dim CustomMessage As String
             Dim MaxIt As Integer = 100
             Dim COMPLIES As Boolean = False
@@ -84,7 +85,7 @@ Module MOD_DeepCalculationCenter
             ' Forcing ToeFS to 1.0 makes the loop run at least once whenever Toe_FS_Cantilever
             ' exceeds 1.
             ST(MyN).ToeFS = 1.0
-            Do Until ST(MyN).ToeFS >= MyR.Toe_FS_Cantilever
+            Do Until ST(MyN).ToeFS >= RequiredToeFS
 ' GoTo nxt from the pile and hydraulic checks returns here and lengthens the wall again, even when
 ' the toe FS already passes.
 nxt:
@@ -154,7 +155,7 @@ nxt:
                             If ST(MyN).FShyd < FHmin Then GoTo nxt
                         End If
                     End If
-                    If ST(MyN).ToeFS >= MyR.Toe_FS_Cantilever Then
+                    If ST(MyN).ToeFS >= RequiredToeFS Then
                         COMPLIES = True
                         ' The new length is copied to the wall only when all checks pass.
                         DS.Staging(Windex).MyWall.L = MyW.RES.L
@@ -166,6 +167,15 @@ nxt:
                 End If
             Loop
             Return COMPLIES
+        End Function
+        ''' <summary>
+        ''' The same search for a supported wall: the tip is lowered until the toe FS for supported
+        ''' walls (Toe_FS) and the pile and hydraulic checks pass; with no supports the cantilever
+        ''' FS applies.
+        ''' </summary>
+        Private Function Optimize_ToeEmbedment_withSupports(ByRef MyN As Integer, ByRef MyW As WallResults, ByRef ST As List(Of Stage), ByRef GWT As GroundWater, ByRef MyB As Boring, ByRef SP As List(Of Support), ByRef MyR As DEEP_Redesign, ByVal MyI As ProjectInformation, ByVal Windex As Integer, ByRef MySoils As List(Of SOIL), ByRef tempUserCode As General_SoilCode, ByRef DS As DesignSection, ByRef TXT_Up As TextBox, ByVal ImpactFromWindex1 As Integer, ByVal DSindex As Integer, ByRef TXT_MSG As TextBox, ByRef PBAR As ProgressBar, ByRef PBARBASE As Integer, ByRef UseCustomLineMode As Boolean, ByRef MyFRM As FormMainNew, ByRef MyScratch As ScratchWriter, ByRef P3 As Project3D_Deep) As Boolean
+            Dim RequiredToeFS As Double = If(SP.Count > 0, MyR.Toe_FS, MyR.Toe_FS_Cantilever)
+            Return Optimize_ToeEmbedment_NoSupports(MyN, MyW, ST, GWT, MyB, MyR, MyI, Windex, MySoils, tempUserCode, DS, TXT_Up, ImpactFromWindex1, DSindex, UseCustomLineMode, TXT_MSG, PBAR, PBARBASE, MyFRM, MyScratch, P3, RequiredToeFS)
         End Function
         Public Function StageCriticalToeFS(ByRef DS As DesignSection, ByRef Windex As Integer) As Integer
             Return StageCriticalToeFS(DS.Staging(Windex).S)

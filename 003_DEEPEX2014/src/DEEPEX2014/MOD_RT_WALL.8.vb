@@ -319,6 +319,26 @@ Partial Module MOD_RT_WALL
         Next
     End Sub
 
+    ''' <summary>
+    ''' Surcharge of the buildings on the wall R: every active footing of every building active at
+    ''' stage MyN is applied as in Calc_RT_WallFootingsSur.
+    ''' </summary>
+    Public Sub Calc_RT_Wall_BuildingsSur(ByRef MyN As Integer, ByRef BL As List(Of Building), ByRef R As RT_Wall, ByRef MyW As WallResults, ByRef Xwall As Double, ByRef Ywall As Double, ByRef ST As Stage, ByRef GWT As GroundWaterStageData, ByRef MyB As Boring,
+                                        ByRef MyU As Integer, ByRef MySoils As List(Of Soil), ByRef DS As DesignSection, ByRef tempUserCode As General_SoilCode, ByRef MyWi As WallInstance, ByRef P3 As Project3D_Deep)
+        If BL Is Nothing OrElse BL.Count = 0 Then Exit Sub
+        Dim THp_Max As Double = R.H * 0.5
+        Dim THM_Max As Double = THp_Max
+        Try
+            For Each B As Building In BL
+                If B.Foot Is Nothing OrElse B.IsActive(Math.Min(MyN, B.IsActive.GetUpperBound(0))) = False Then Continue For
+                For Each F As Footing In B.Foot
+                    If F.IsActive(MyN) Then Calc_RT_Wall_FootingSur(MyN, R, F, MyW, Xwall, MyW.RES.y, ST, MyU, DS, tempUserCode, THp_Max, THM_Max, MyWi, P3)
+                Next
+            Next
+        Catch ex As Exception
+        End Try
+    End Sub
+
     Public Sub Calc_RT_WallFootingsSur(ByRef MyN As Integer, ByRef R As RT_Wall, ByRef FT As List(Of Footing), ByRef MyW As WallResults, ByRef Xwall As Double, ByRef Ywall As Double, ByRef ST As Stage, ByRef GWT As GroundWaterStageData, ByRef MyB As Boring,
                                         ByRef MyU As Integer, ByRef MySoils As List(Of Soil), ByRef DS As DesignSection, ByRef tempUserCode As General_SoilCode, ByRef MyWi As WallInstance, ByRef P3 As Project3D_Deep)
         If FT.Count = 0 Then Exit Sub

@@ -93,6 +93,71 @@ Partial Friend Module MOD_SteelConnectionCalculator
 
 		End Function
 
+		''' <summary>
+		''' Checks the user-defined web stiffeners (two plates Height x T, welded on four lines of
+		''' length Width) against the largest stiffener forces of RES.STIFFEQ. Tension: PHIt*Fy*Ast;
+		''' compression: the plates with a 25*tw web strip as a column of length 0.75 x clear web
+		''' depth (FPnColumnAISC_360_16 with PHIc); outstand Height/T within 0.56*Sqrt(E/Fy);
+		''' welds at strength Fw (force divided by WeldForceDiv). Units are those of the connection
+		''' checks (kip, in, ksi).
+		''' </summary>
+		Private Sub CheckStiffenerPlates(ByRef C As SteelConnection, ByRef RES As SteelConnectionResults, ByVal PHIt As Double, ByVal PHIc As Double,
+										 ByVal Fw As Double, ByVal WeldForceDiv As Double)
+			Const Esteel As Double = 29000
+			Dim PreqC, PreqT As Double
+			For Each x In RES.STIFFEQ
+				PreqC = Math.Max(PreqC, x.StiffenerForceReqC)
+				PreqT = Math.Max(PreqT, x.StiffenerForceReqT)
+			Next
+			If PreqC > 0 Or PreqT > 0 Then
+				RES.StiffSummary.StiffenersRequired = SteelConnectionResults.enumTrueFalseOrNA.True
+			Else
+				RES.StiffSummary.StiffenersRequired = SteelConnectionResults.enumTrueFalseOrNA.False
+			End If
+			Dim Fy As Double = C.Beam.Fy
+			Dim H As Double = C.Stiffener.Height
+			Dim T As Double = C.Stiffener.T
+			Dim hWeb As Double = C.Beam.D - 2 * C.Beam.tf
+			Dim Ast As Double = 2 * H * T
+			Dim Acol As Double = Ast + 25 * C.Beam.tw ^ 2
+			Dim Icol As Double = T * (2 * H + C.Beam.tw) ^ 3 / 12
+			RES.StiffStageSummary.ForceTprovided = PHIt * Fy * Ast
+			RES.StiffStageSummary.ForceCprovided = FPnColumnAISC_360_16(0.75, hWeb, Icol, Acol, Fy, Esteel, PHIc)
+			RES.StiffStageSummary.AstMin = Math.Max(PreqC, PreqT) / (PHIt * Fy)
+			Dim rat As Double = 0
+			If RES.StiffStageSummary.ForceCprovided > 0 Then rat = PreqC / RES.StiffStageSummary.ForceCprovided
+			If RES.StiffStageSummary.ForceTprovided > 0 Then rat = Math.Max(rat, PreqT / RES.StiffStageSummary.ForceTprovided)
+			RES.StiffStageSummary.StressCheckPlates = rat
+			RES.StiffSummary.OK = rat <= 1 And H / T <= 0.56 * Math.Sqrt(Esteel / Fy)
+			' welds: four lines of length Width, throat 0.707 x size
+			Dim Pweld As Double = Math.Max(PreqC, PreqT) / WeldForceDiv
+			RES.StiffenerRes.Wmin = Pweld / (Fw * 0.707 * C.Stiffener.Width * 4)
+			RES.StiffenerRes.OK = C.Stiffener.Weld >= RES.StiffenerRes.Wmin
+			RES.StiffStageSummary.StressCheck = Math.Max(rat, RES.StiffenerRes.Wmin / C.Stiffener.Weld)
+			RES.StiffStageSummary.Hstiff = H
+			RES.StiffStageSummary.Tstiff = T
+			RES.StiffStageSummary.Twelds = C.Stiffener.Weld
+		End Sub
+		''' <summary>AISC 360-16 J10.8: phi 0.90 (LRFD) or 1/1.67 (ASD) on the plates, weld strength by method.</summary>
+		Sub CheckStiffenerAISC_360_16(ByRef C As SteelConnection, ByVal MyPcomp As Double, ByVal MyPtension As Double,
+									  ByRef RES As SteelConnectionResults, ByRef IsASD As Boolean)
+			Dim PHI As Double = 0.9
+			If IsASD Then PHI = 1 / 1.67
+			CheckStiffenerPlates(C, RES, PHI, PHI, If(IsASD, RES.WeldStrengthStrut.faWelds, RES.WeldStrengthStrut.fyWelds), 1)
+		End Sub
+		''' <summary>LRFD: phi 0.90 on the plates, welds at their design strength.</summary>
+		Sub CheckStiffenerLRFD(ByRef C As SteelConnection, ByVal MyPcomp As Double, ByVal MyPtension As Double, ByRef RES As SteelConnectionResults)
+			CheckStiffenerPlates(C, RES, 0.9, 0.9, RES.WeldStrengthStrut.fyWelds, 1)
+		End Sub
+		''' <summary>
+		''' ASD: the stiffener forces carry the ASD flange-force multiplier MyPFS, so the plates are
+		''' checked at yield; the welds take the unmultiplied force at their allowable stress.
+		''' </summary>
+		Sub CheckStiffenerASD(ByRef C As SteelConnection, ByVal MyNbear As Double, ByVal MyPcomp As Double, ByVal MyPtension As Double, ByVal MyPFS As Double,
+							  ByRef RES As SteelConnectionResults)
+			CheckStiffenerPlates(C, RES, 1.0, 1.0, RES.WeldStrengthStrut.faWelds, MyPFS)
+		End Sub
+
 		Sub AutoDesignStiffenerAISC_360_16(ByRef C As SteelConnection, ByVal MyPcomp As Double, ByVal MyPtension As Double,
 								 ByRef RES As SteelConnectionResults, ByRef IsASD As Boolean)
 

@@ -6,6 +6,27 @@ Partial Module MOD_Wales3D
     Partial Public Class WaleSegment
 
         ''' <summary>
+        ''' Soil arching along the wall segment of this wale: the line loads wi/wj of stage MyN are
+        ''' multiplied by the factors of ArchingAnalysisWithSurfaces3D, taken between the ground
+        ''' surface (Surfaces3D(0)) and the excavation surface of the wale's wall perimeter. Without
+        ''' such an excavation surface the loads stay as they are.
+        ''' </summary>
+        Public Sub PerformArchingAnalysis(ByRef WP As List(Of WallPerimeter), ByRef MyN As Integer, ByRef SUR As List(Of Surface3D), ByRef NN As List(Of NODE), ByRef NV As List(Of NODE_VAR),
+                                          Optional ByVal Loffset As Double = 0, Optional ByVal Istart1 As Integer = -1, Optional ByVal Iend2 As Integer = -1)
+            Dim iExc As Integer = WP(WP_Index).ReturnRelatedExcavationSurfaceIndex(SUR)
+            If iExc < 0 Then Exit Sub
+            Dim WS As MOD_WallPerimeters.WallSegment = WP(WP_Index).SEGS(WS_Index)
+            Dim Arch() As Double = ArchingAnalysisWithSurfaces3D(MyN, SUR(0), SUR(iExc), WS, NN, NV, Loffset, Istart1, Iend2)
+            Dim i1 As Integer = Math.Max(Istart1, 0)
+            Dim i2 As Integer = MyWaler.x.GetUpperBound(0)
+            If Iend2 > -1 Then i2 = Iend2
+            For i As Integer = i1 To i2
+                MyWaler.RES(MyN).wi(i) *= Arch(i)
+                MyWaler.RES(MyN).wj(i) *= Arch(i)
+            Next
+        End Sub
+
+        ''' <summary>
         ''' Writes the loading patterns as one GENNAME element holding a WaleLoadingPattern element
         ''' per pattern, read back by ReadWaleLoadingPatternsXML.
         ''' </summary>

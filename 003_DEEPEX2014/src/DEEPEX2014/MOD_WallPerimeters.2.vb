@@ -281,7 +281,7 @@ Partial Module MOD_WallPerimeters
                 IsActive(j) = True
             Next
         End Sub
-        Private Function ReturnRelatedExcavationSurfaceIndex(ByRef SUR As List(Of Surface3D)) As Integer
+        Public Function ReturnRelatedExcavationSurfaceIndex(ByRef SUR As List(Of Surface3D)) As Integer
             ReturnRelatedExcavationSurfaceIndex = -1
             If IsNothing(SUR) Then Exit Function
             For i = 0 To SUR.Count - 1

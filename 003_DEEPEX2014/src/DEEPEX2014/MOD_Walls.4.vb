@@ -84,6 +84,65 @@ Partial Module MOD_Walls
     ''' <summary>
     ''' Plain concrete gets one capacity per node, used for both the left and right side.
     ''' </summary>
+    ''' <summary>
+    ''' Vinyl sheet pile wall: the published moment per unit length of the section (Mallow under a
+    ''' service steel code, Mult otherwise, which the caller then divides by the wall factor) times
+    ''' the wall spacing S at every node, and the moment stress check against it (10 when the
+    ''' capacity is zero), as for the corrugated sheets.
+    ''' </summary>
+    Public Sub VinylSHEETWALL_Mcapacity(ByVal MyN As Integer, ByRef MyW As WallBeamResults, ByVal UseWallAxial As Boolean, ByRef MyP() As Double, ByVal MyU As Integer, ByRef DS As DesignSection,
+                                        ByVal FS As Double, ByRef MyWsec As Wall, ByRef UNB As WallUnbracedLengthTemporary)
+        Dim Mseg As Double = MyWsec.MyVinylSheet.Mult
+        If SteelCodes(DS.MySteelCode).IsService Then Mseg = MyWsec.MyVinylSheet.Mallow
+        Mseg *= MyWsec.S
+        For N As Integer = 0 To MyW.Nd
+            If MyW.DoNotUseBaseWall(N, MyN) Then Continue For
+            MyW.MultL(N, MyN) = Mseg
+            MyW.MultR(N, MyN) = Mseg
+            If Mseg > 0 Then
+                MyW.StressCheck(N, MyN) = Math.Abs(MyW.M(N, MyN)) / Mseg
+                MyW.MyXML(N, MyN).Add_FractionOneByTwoExtended("Wall Stress check RAT", "M", "M", "xx", "", "Spacing", "wall", "", "M", "cap", "", Math.Round(MyW.StressCheck(N, MyN), 3), DS.ProjectInfo.UnitM, Math.Round(MyW.M(N, MyN), DS.ProjectInfo.RoundM), 1.0, 1.0, Math.Round(MyWsec.S, 3), 1, Math.Round(Mseg, DS.ProjectInfo.RoundM))
+            Else
+                MyW.StressCheck(N, MyN) = 10
+                MyW.MyXML(N, MyN).Add_SimpleText("Moment capacity is zero, set stress check to 10")
+            End If
+            MyW.StressCheckM(N, MyN) = MyW.StressCheck(N, MyN)
+        Next N
+    End Sub
+    ''' <summary>
+    ''' Steel sheet pile wall: RbX * Fy * Sxx of the sheet per unit length (the plastic modulus
+    ''' when the project uses it for sheet piles), in project units as Sxx * Fy * ConvDX^3 * ConvE,
+    ''' times the wall spacing S at every node, with the moment stress check against it (10 when
+    ''' the capacity is zero). The caller divides by the wall factor for strength codes.
+    ''' </summary>
+    Public Sub SHEETWALL_Mcapacity(ByVal MyN As Integer, ByRef MyW As WallBeamResults, ByRef ST As Stage, ByRef MyP() As Double, ByRef DS As DesignSection, ByVal FS As Double,
+                                   ByRef MyWsec As Wall, ByRef SC As SoilCodeCase, ByRef UNB As WallUnbracedLengthTemporary, ByRef MyWinst As WallInstance)
+        Dim MyI As ProjectInformation = DS.ProjectInfo
+        Dim Sx As Double = MyWsec.Sheet.Sxx
+        If MOD_3D_Project.Project3D.UsePlasticSectionModulusForSheetPiles Then
+            Sx = MyWsec.Sheet.Zxx
+            If Sx <= 0 Then Sx = SheetPilePlasticSectionModulus(MyWsec.Sheet, MyI)
+        End If
+        Dim Fb As Double = SteelCodes(DS.MySteelCode).RbX * MyWsec.FySteel
+        Dim Mseg As Double = Sx * Fb * MyI.ConvDX ^ 3 * MyI.ConvE * MyWsec.S
+        For N As Integer = 0 To MyW.Nd
+            If MyW.DoNotUseBaseWall(N, MyN) Then Continue For
+            MyW.MultL(N, MyN) = Mseg
+            MyW.MultR(N, MyN) = Mseg
+            With MyW.MyXML(N, MyN)
+                .Add_SimpleEqual("S", "xx", Math.Round(Sx, MyI.RoundSX), MyI.UnitSxx)
+                .Add_SimpleEqual("F", "b", Math.Round(Fb, 3), MyI.UnitFy)
+                .Add_SimpleEqual("M", "cap", Math.Round(Mseg, MyI.RoundM), MyI.UnitM)
+            End With
+            If Mseg > 0 Then
+                MyW.StressCheck(N, MyN) = Math.Abs(MyW.M(N, MyN)) / Mseg
+            Else
+                MyW.StressCheck(N, MyN) = 10
+                MyW.MyXML(N, MyN).Add_SimpleText("Moment capacity is zero, set stress check to 10")
+            End If
+            MyW.StressCheckM(N, MyN) = MyW.StressCheck(N, MyN)
+        Next N
+    End Sub
     Public Sub Mcapacity_PlainWall(ByRef MyN As Integer, ByRef MyW As WallBeamResults, ByRef MyU As Integer, ByRef MyI As ProjectInformation, ByRef MyWsec As Wall, ByRef MyXML As MyXML_Result)
         Try
             Dim i As Integer, mcap As Double, Ec As Double, MyA As Double

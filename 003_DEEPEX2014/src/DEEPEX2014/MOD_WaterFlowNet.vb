@@ -3468,6 +3468,86 @@ check_yL:               For j = 0 To jb
         End Sub
 
         ''' <summary>
+        ''' Steady flow net for several walls: builds the multi-wall grid, solves the heads, then
+        ''' writes pressures, wall pressures and flows. Any exception leaves FlowNetIsCalculated False.
+        ''' </summary>
+        Public Shared Sub Solve_FiniteDifferenceFlowMultipleWalls(ByVal MyN As Integer, ByVal Niter As Integer, ByRef MyST As MOD_StageClass.Stage, ByRef GRF As MODgraphs.GraphSetting, ByRef MyU As Integer, ByRef MySoils As List(Of MODsoils.Soil), ByRef tempUserCode As MOD_SoilCodes.General_SoilCode, ByRef DS As MOD_DesignSectionClass.DesignSection, MyB As MOD_BoringClass.Boring, ByRef UseCustomLineMode As Boolean, ByRef P3 As MOD_3D_Project.Project3D_Deep)
+            Dim Ny_A() As Integer = Nothing
+            Dim nxW() As Integer = Nothing
+            Dim nyW() As Integer = Nothing
+            Try
+                SetUp_FlowNetMultipleWalls(MyN, MyST, GRF, Ny_A, nxW, nyW, MySoils, tempUserCode, DS, MyB, UseCustomLineMode, P3)
+                If MyST.Water.Mode = MODwater.WaterModes.FiniteElement_PLAXIS Then
+                    MODwater.Perform_FiniteDifferenceFlowIterationsFEM(DS, MyN, MyST.Pwp)
+                Else
+                    MODwater.Perform_FiniteDifferenceFlowIterations(MyST.Pwp, Niter, Ny_A)
+                End If
+                Place_FlowNetResultsMultipleWalls(MyN, MyST, Ny_A, nxW, MyU, DS, P3)
+            Catch ex As Exception
+                MyST.FlowNetIsCalculated = False
+            End Try
+        End Sub
+
+        ''' <summary>
+        ''' Transient flow net for several walls. The grid and boundaries are those of the steady
+        ''' solver; the water table nodes that may drop are freed, the storage fields are set from
+        ''' the soils, the start heads come from a steady solve (TransientInitializeMode 0) or from
+        ''' the stage water pressures, and then the time stepping loop runs.
+        ''' </summary>
+        Public Shared Sub Solve_FiniteDifferenceFlowMultipleWallsTransientFlow(ByVal MyN As Integer, ByVal Niter As Integer, ByRef MyST As MOD_StageClass.Stage, ByRef GRF As MODgraphs.GraphSetting, ByRef MyU As Integer, ByRef MySoils As List(Of MODsoils.Soil), ByRef tempUserCode As MOD_SoilCodes.General_SoilCode, ByRef DS As MOD_DesignSectionClass.DesignSection, MyB As MOD_BoringClass.Boring, ByRef UseCustomLineMode As Boolean, ByRef P3 As MOD_3D_Project.Project3D_Deep)
+            Dim Ny_A() As Integer = Nothing
+            Dim nxW() As Integer = Nothing
+            Dim nyW() As Integer = Nothing
+            Dim gw As Double
+            Try
+                SetUp_FlowNetMultipleWalls(MyN, MyST, GRF, Ny_A, nxW, nyW, MySoils, tempUserCode, DS, MyB, UseCustomLineMode, P3)
+                SetMovableIntitialGridPoints(MyN, MyST.Pwp, nxW, nyW, Ny_A, DS)
+                gw = DS.Water(0).g
+                If DS.ProjectInfo.UnitSystem = 1 Then gw = gw * 0.001
+                InitializeTransientFields(MyST.Pwp, MySoils, MyB, DS, P3, MyN, gw)
+                EnsureKyIsInitialized(MyST.Pwp)
+                If MyST.Water.TransientInitializeMode = 0 Then
+                    MODwater.Perform_FiniteDifferenceFlowIterations(MyST.Pwp, Niter, Ny_A)
+                Else
+                    InitializeWaterHeadsFromPreviousStage(MyST.Pwp, MySoils, DS, MyN, 1)
+                End If
+                If MyST.Water.UseAdaptiveTimeStep Then
+                    PerformTransientTimeSteppingLoop_MultiPhase(MyST, Ny_A, nxW, nyW, DS, MyN, MyU, P3)
+                Else
+                    PerformTransientTimeSteppingLoop_FixedTimeStep_NoLearning(MyST, Ny_A, nxW, nyW, DS, MyN, MyU, P3)
+                End If
+                Place_FlowNetResultsMultipleWalls(MyN, MyST, Ny_A, nxW, MyU, DS, P3)
+            Catch ex As Exception
+                MyST.FlowNetIsCalculated = False
+            End Try
+        End Sub
+
+        ''' <summary>
+        ''' Grid, flow nodes and default boundaries of the multi-wall flow net; the first, last and
+        ''' centre water table nodes get a fixed head, as in the single-wall solver.
+        ''' </summary>
+        Private Shared Sub SetUp_FlowNetMultipleWalls(ByVal MyN As Integer, ByRef MyST As MOD_StageClass.Stage, ByRef GRF As MODgraphs.GraphSetting, ByRef Ny_A() As Integer, ByRef nxW() As Integer, ByRef nyW() As Integer, ByRef MySoils As List(Of MODsoils.Soil), ByRef tempUserCode As MOD_SoilCodes.General_SoilCode, ByRef DS As MOD_DesignSectionClass.DesignSection, MyB As MOD_BoringClass.Boring, ByRef UseCustomLineMode As Boolean, ByRef P3 As MOD_3D_Project.Project3D_Deep)
+            Dim jc As Integer
+            Set_GroundWaterGrid_MultWalls(MyN, MyST, MyST.Pwp, GRF, Ny_A, nxW, nyW, MySoils, tempUserCode, MyB, DS, UseCustomLineMode, P3)
+            Set_FullFlowNodes_MultWALLS(MyN, MyST.Pwp, Ny_A, nxW, nyW, DS)
+            Set_DefaultFlowBoundaries_MultWALLS(MyN, MyST, MyST.Pwp, nxW, nyW, DS)
+            jc = MyST.Pwp.GetUpperBound(0)
+            MyST.Pwp(0, Ny_A(0)).DefinedHead = True
+            MyST.Pwp(jc, Ny_A(jc)).DefinedHead = True
+        End Sub
+
+        ''' <summary>
+        ''' Pressures, wall pressures, flows and velocities of a solved multi-wall flow net.
+        ''' </summary>
+        Private Shared Sub Place_FlowNetResultsMultipleWalls(ByVal MyN As Integer, ByRef MyST As MOD_StageClass.Stage, ByRef Ny_A() As Integer, ByRef nxW() As Integer, ByRef MyU As Integer, ByRef DS As MOD_DesignSectionClass.DesignSection, ByRef P3 As MOD_3D_Project.Project3D_Deep)
+            MyST.FlowNetIsCalculated = True
+            MODwater.PlaceU_FiniteDifferenceFlow(MyST.Pwp, MyU, DS.ProjectInfo, DS.Staging(0).Water)
+            U_Wall_FlowNet_MultWalls(MyN, MyST.Pwp, MyU, DS.ProjectInfo, DS, P3)
+            CalculateWaterFlowsMultWalls(MyN, MyST.Pwp, Ny_A, nxW, DS)
+            CalculateVelocityField(MyST.Pwp)
+        End Sub
+
+        ''' <summary>
         ''' Only SyMin, maxRowsPerStep, dtIncreaseFactor, dtDecreaseFactor and
         ''' noWTMoveStepsNeededForIncrease are read by the code in this class.
         ''' </summary>

@@ -807,7 +807,7 @@ Partial Module MODgraphs
         MyD.ShowYvalues = False
         MyD.FillSeries = False
         MyD.MyFillBrush = New SolidBrush(Color.Empty)
-
+        MyD.MyFont = New System.Drawing.Font("Arial", 8, FontStyle.Regular) ' the graphs' label font
     End Sub
 
 #End Region

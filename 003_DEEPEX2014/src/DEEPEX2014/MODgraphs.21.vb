@@ -34,6 +34,7 @@ Partial Module MODgraphs
         Dim CustomType As Integer
         Dim ShowArrows As Boolean
         Dim ArrowsPointOut As Boolean
+        Dim MyFont As System.Drawing.Font   'Font of the series' labels
 
     End Structure
 

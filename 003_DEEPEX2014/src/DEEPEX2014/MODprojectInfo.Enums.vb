@@ -38,7 +38,7 @@ Partial Module MODprojectInfo
         ' True in the English (US) unit system, code 1 (UnitConvert(0)).
         Public ReadOnly Property UseEnglish As Boolean
             Get
-                Return UnitSystem = UNITS.English
+                Return UnitSystem = MODprojectInfo.eUnitSystem.English
             End Get
         End Property
     End Structure

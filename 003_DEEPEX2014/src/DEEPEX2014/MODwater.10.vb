@@ -349,7 +349,7 @@ Partial Module MODwater
 
                     'THIS HAS MULTIPLE WALLS
                     If Windex = 0 Then
-                        Call Solve_FiniteDifferenceFlowMultipleWalls(n, WaterFlowSuggestedIterations(MyBR, MySoils, Math.Max(MyST.Water.Z, MyST.Water.Zexc)), MyST, OptSingle, MyI.UnitSystem, MySoils, tempUserCode, DS, MyBR,
+                        Call FlowNetCalculator.Solve_FiniteDifferenceFlowMultipleWalls(n, WaterFlowSuggestedIterations(MyBR, MySoils, Math.Max(MyST.Water.Z, MyST.Water.Zexc)), MyST, OptSingle, MyI.UnitSystem, MySoils, tempUserCode, DS, MyBR,
                                                             UseCustomLineMode, P3)
                         Call FlowNetCalculator.Calculate_GWT_SoilStresses_MultWALLS(MyST.Pwp, n, MyBR, MyI.UnitSystem, MySoils, DS, tempUserCode, P3, MyST)
 

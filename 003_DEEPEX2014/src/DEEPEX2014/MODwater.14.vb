@@ -361,6 +361,50 @@ Partial Module MODwater
     End Sub
 
     ''' <summary>
+    ''' Puts every outline point of the wall R on a grid node: a point between two columns gets a
+    ''' new column at its X, and a point between two rows of its column gets a new row at its Y.
+    ''' Points on or outside the grid edges are left alone. nxW1, nxW2 and nyW move with the
+    ''' columns and rows inserted before them, and Ny_A is resized to the new column count.
+    ''' </summary>
+    Public Sub Insert_RT_Wall_InFlowNet(MyN As Integer, ByRef R As RT_Wall, ByRef MyW As WallResults, ByRef MyST As Stage, ByRef Pw(,) As GroundWaterPoint, ByRef GWT As GroundWaterStageData, ByRef GRF As GraphSetting, ByRef Ny_A() As Integer, ByRef nxW1 As Integer, ByRef nxW2 As Integer, ByRef nyW As Integer)
+        Dim k, I, J, Ip As Integer
+        Dim xk, yk As Double
+        If R.x Is Nothing OrElse R.y Is Nothing Then Exit Sub
+        For k = 0 To Min(R.x.GetUpperBound(0), R.y.GetUpperBound(0))
+            xk = R.x(k)
+            yk = R.y(k)
+            ' Column: the first column at or right of xk.
+            Ip = -1
+            For I = 0 To Pw.GetUpperBound(0)
+                If Round(Pw(I, 0).X, 6) >= Round(xk, 6) Then
+                    Ip = I
+                    Exit For
+                End If
+            Next
+            If Ip <= 0 Then Continue For
+            If Round(Pw(Ip, 0).X, 6) <> Round(xk, 6) Then
+                Insert_Column_InGWParray(Pw, Ip, xk)
+                If Ip <= nxW1 Then nxW1 += 1
+                If Ip <= nxW2 Then nxW2 += 1
+            End If
+            ' Row: the first row at or below yk in that column.
+            J = -1
+            For I = 0 To Pw.GetUpperBound(1)
+                If Round(Pw(Ip, I).Y, 6) <= Round(yk, 6) Then
+                    J = I
+                    Exit For
+                End If
+            Next
+            If J <= 0 Then Continue For
+            If Round(Pw(Ip, J).Y, 6) <> Round(yk, 6) Then
+                Insert_Row_InGWParray(Pw, J, Ip, yk)
+                If J <= nyW Then nyW += 1
+            End If
+        Next
+        ReDim Preserve Ny_A(Pw.GetUpperBound(0))
+    End Sub
+
+    ''' <summary>
     ''' Iins must be between 1 and N, since both neighbours are needed. Y is interpolated linearly
     ''' in each row. Example: neighbours (0,10) and (4,6) with Xins 1 give Y = 9.
     ''' </summary>

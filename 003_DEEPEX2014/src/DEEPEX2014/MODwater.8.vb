@@ -246,6 +246,36 @@ Partial Module MODwater
     End Sub
 
     ''' <summary>
+    ''' Set_StandardGWTboundary for the grid around a retaining wall R. Case 12 is the corner node
+    ''' at wall point 2, whose two neighbours (I, J-1) below and (I+1, J) beside are set by the
+    ''' caller; each weight is k/dr over the sum, as in the two-direction cases.
+    ''' </summary>
+    Sub Set_StandardGWTboundary_RT_Wall(ByRef R As RT_Wall, ByRef Pw(,) As GroundWaterPoint, iX As Integer, jY As Integer, Optional MyCase As Integer = 0)
+        If MyCase <> 12 Then
+            Set_StandardGWTboundary(Pw, iX, jY, MyCase)
+            Exit Sub
+        End If
+        Dim n As Integer = 1
+        Dim dr(n), MyK(n), sumKDL As Double
+        ReDim Preserve Pw(iX, jY).Fr(n)
+        ReDim Preserve Pw(iX, jY).I(n)
+        ReDim Preserve Pw(iX, jY).J(n)
+        Pw(iX, jY).n = n
+        Pw(iX, jY).I(0) = iX : Pw(iX, jY).J(0) = jY - 1
+        Pw(iX, jY).I(1) = iX + 1 : Pw(iX, jY).J(1) = jY
+        For i As Integer = 0 To n
+            With Pw(Pw(iX, jY).I(i), Pw(iX, jY).J(i))
+                dr(i) = Math.Sqrt((Pw(iX, jY).X - .X) ^ 2 + (Pw(iX, jY).Y - .Y) ^ 2)
+                MyK(i) = If(i = 0, .ky, .kx)
+            End With
+        Next
+        sumKDL = MyK(0) / dr(0) + MyK(1) / dr(1)
+        For i As Integer = 0 To n
+            Pw(iX, jY).Fr(i) = MyK(i) / dr(i) / sumKDL
+        Next
+    End Sub
+
+    ''' <summary>
     ''' Runs nIter+1 sweeps. Each new H is built only from the neighbours' Ho of the previous sweep,
     ''' so the order of the sweep does not change the result. Ho must be set before the call. Rows
     ''' below Ny_A(i) in column i are neither solved nor copied.

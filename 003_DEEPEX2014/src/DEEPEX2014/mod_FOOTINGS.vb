@@ -74,6 +74,40 @@ Partial Public Module MOD_Footings
         End If
     End Sub
 
+    ''' <summary>
+    ''' A building's surcharge on the wall in stage MyN: the lateral pressure of each of its
+    ''' footings active then, by the section's distribution approach as for single footings, with
+    ''' the building's load factor LF. Approaches that need the soil profile (CIRIA, WMATA) use
+    ''' the plain elastic distribution.
+    ''' </summary>
+    Public Sub Calculate_BuildingSurchargeOnWall(ByVal MyN As Integer, ByRef B As MOD_Buildings.Building, ByRef Foot(,) As Footing, ByRef MyW As WallResults, ByRef MyB As Boring, ByRef ST As Stage, ByRef DS As DesignSection, ByVal LF As Double, ByRef MyWi As WallInstance, ByRef MyScratch As ScratchWriter, ByRef P3 As Project3D_Deep)
+        If Foot Is Nothing Then Exit Sub
+        For Each FT As Footing In Foot
+            If FT Is Nothing Then Continue For
+            Dim i As Integer = Math.Min(FT.IsActive.GetUpperBound(0), MyN)
+            If Not FT.IsActive(i) Then Continue For
+            If MyScratch IsNot Nothing Then MyScratch.WriteMSG("            Building " & B.Name & ", footing " & FT.Name & ": LF= " & LF)
+            Select Case DS.OptUseDistributionSurchargeApproachLEM
+                Case 1, 2, 7
+                    If FT.TreatAsPointLoad(i) Then
+                        Calculate_Footing_Sx_Wall_TwoWayDistribution(FT, MyN, ST, DS, LF, MyW, 0, MyWi, P3)
+                    Else
+                        Calculate_Footing_Sx_Wall_TwoWayDistributionFULLAREA(FT, MyN, ST, DS, LF, MyW, False, MyWi, P3)
+                    End If
+                Case 3
+                    If FT.TreatAsPointLoad(i) Then
+                        Calculate_Footing_Sx_Wall_TwoWayDistribution(FT, MyN, ST, DS, LF, MyW, -1, MyWi, P3)
+                    Else
+                        Calculate_Footing_Sx_Wall_TwoWayDistributionFULLAREA(FT, MyN, ST, DS, LF, MyW, True, MyWi, P3)
+                    End If
+                Case 4
+                    Calculate_Footing_Sx_Wall_FromSVxKa(FT, MyN, ST, DS, LF, MyW, True, MyWi, P3)
+                Case Else
+                    Calculate_Footing_Sx_Wall(FT, MyN, ST, MyW, False, DS, LF, MyWi, MyScratch, P3)
+            End Select
+        Next
+    End Sub
+
     Public Sub Calculate_FootingStressesOnWallOnlyHorizontal(ByRef FT As List(Of Footing), ByRef MyW As WallResults, ByRef ST As Stage, ByRef MyN As Integer, ByRef DS As DesignSection, ByRef tempUserCode As General_SoilCode, ByRef SoilCase1 As Integer, ByRef EchoString As String, ByRef DR_Side As Integer, ByRef UseStandardFactorB As Boolean, ByRef StandardFactor As Double, ByRef Windex As Integer, ByRef MySoils As List(Of Soil), ByRef Winst As WallInstance, ByRef OptConsiderWallList As Boolean, ByRef MyScratch As ScratchWriter, ByRef P3 As Project3D_Deep, OptIncludeLateralFootingLoads As Boolean)
         Dim i As Integer
         Dim FTSignChange As Double = 0.25

@@ -313,7 +313,7 @@ Partial Module MOD_DeepCalculator
             If Not P3.HasPilesInSupportElementGroups Then Exit Sub
 
             Dim analyzePile As New MOD_PileSettlementAnalysis.PileAnalysisCalculator
-            analyzePile.OptpasFromFEM3RENVEVO = True
+            analyzePile.OptpasFromFEM3DEEPEX = True
 
             For SectionN As Integer = 1 To P3.NonHelicalSections.Count
 
@@ -446,7 +446,7 @@ Partial Module MOD_DeepCalculator
                 C = New MOD_PileSettlementAnalysis.PileAnalysisCalculator()
                 Mod_Math.Array_Copy(MplsCONC, C.MPLwithConc)
                 Mod_Math.Array_Copy(MplNoConc, C.MPLwithoutConcrete)
-                C.OptpasFromFEM3RENVEVO = True
+                C.OptpasFromFEM3DEEPEX = True
 
                 For Each SE As MOD_SupportElement.SupportElement In L
                     If SE.Type = 4 Then

@@ -193,6 +193,40 @@ Partial Module MOD_SubwayAlignment
         End Function
 
         ''' <summary>
+        ''' Whether a line can run from station A (leaving at NodeAEnd in the direction NodeAStart to
+        ''' NodeAEnd) into station B. 1: B entered at NodeBStart in its own direction; 2: B entered at
+        ''' NodeBEnd, run the other way; 0: no connection. The plan distance between the exit and the
+        ''' entry must lie between MinDist and MaxDist, the chord may turn at most MaxTurnAngle from
+        ''' each station axis, and the two axes may differ by at most MaxAxisAngle (radians). A
+        ''' station without a road has no route.
+        ''' </summary>
+        Public Shared Function StationsConnectionCheck(ByRef NodeAStart As Node3D, ByRef NodeAEnd As Node3D, ByRef NodeBStart As Node3D, ByRef NodeBEnd As Node3D, ByRef roadAindex As List(Of Int32), ByRef roadBindex As List(Of Int32), ByVal MinDist As Double, ByVal MaxDist As Double, ByVal MaxTurnAngle As Double, ByVal MaxAxisAngle As Double) As Int32
+            If roadAindex Is Nothing OrElse roadBindex Is Nothing OrElse roadAindex.Count = 0 OrElse roadBindex.Count = 0 Then Return 0
+            Dim Angle = Function(x1 As Double, y1 As Double, x2 As Double, y2 As Double) As Double
+                            Dim l As Double = Math.Sqrt(x1 * x1 + y1 * y1) * Math.Sqrt(x2 * x2 + y2 * y2)
+                            If l = 0 Then Return Math.PI
+                            Return Math.Acos(Math.Max(-1.0, Math.Min(1.0, (x1 * x2 + y1 * y2) / l)))
+                        End Function
+            Dim ax As Double = NodeAEnd.X - NodeAStart.X
+            Dim ay As Double = NodeAEnd.Y - NodeAStart.Y
+            For Result As Int32 = 1 To 2
+                Dim BIn As Node3D = If(Result = 1, NodeBStart, NodeBEnd)
+                Dim BOut As Node3D = If(Result = 1, NodeBEnd, NodeBStart)
+                Dim gx As Double = BIn.X - NodeAEnd.X
+                Dim gy As Double = BIn.Y - NodeAEnd.Y
+                Dim bx As Double = BOut.X - BIn.X
+                Dim by As Double = BOut.Y - BIn.Y
+                Dim d As Double = Math.Sqrt(gx * gx + gy * gy)
+                If d < MinDist OrElse d > MaxDist Then Continue For
+                If Angle(ax, ay, gx, gy) > MaxTurnAngle Then Continue For
+                If Angle(gx, gy, bx, by) > MaxTurnAngle Then Continue For
+                If Angle(ax, ay, bx, by) > MaxAxisAngle Then Continue For
+                Return Result
+            Next
+            Return 0
+        End Function
+
+        ''' <summary>
         ''' Converts the four end points to NODE and copies only X, Y and Z back from the found
         ''' route. Returns an empty list, never Nothing, when no route is found.
         ''' </summary>
