@@ -125,6 +125,37 @@ Partial Module MOD_Walls
         End If
         Dim Fb As Double = SteelCodes(DS.MySteelCode).RbX * MyWsec.FySteel
         Dim Mseg As Double = Sx * Fb * MyI.ConvDX ^ 3 * MyI.ConvE * MyWsec.S
+        SetSteelWallMcap(MyN, MyW, Sx, Fb, Mseg, MyI)
+    End Sub
+    ''' <summary>
+    ''' Steel soldier pile (no concrete reinforcement): RbX * Fy * Sxx of the pile beam (two
+    ''' channels when UseDoubleChannel), in project units as Sxx * Fy * ConvDX^3 * ConvE, per
+    ''' pile at every node, with the moment stress check against it (10 when the capacity is
+    ''' zero). The caller divides by the wall factor for strength codes.
+    ''' </summary>
+    Public Sub SPWALL_Mcapacity(ByVal MyN As Integer, ByRef MyW As WallBeamResults, ByRef ST As Stage, ByRef MyP() As Double, ByRef DS As DesignSection, ByVal FS As Double,
+                                ByRef MyWsec As Wall, ByRef MyI As ProjectInformation, ByRef SC As SoilCodeCase, ByRef UNB As WallUnbracedLengthTemporary)
+        Dim Sx As Double = MyWsec.Beam.Sxx
+        If MyWsec.UseDoubleChannel Then Sx *= 2
+        Dim Fb As Double = SteelCodes(DS.MySteelCode).RbX * MyWsec.FySteel
+        Dim Mseg As Double = Sx * Fb * MyI.ConvDX ^ 3 * MyI.ConvE
+        SetSteelWallMcap(MyN, MyW, Sx, Fb, Mseg, MyI)
+    End Sub
+    ''' <summary>
+    ''' Steel beams set in unreinforced concrete (soldier pile and tremie concrete, unreinforced
+    ''' secant or tangent piles): the bending capacity is that of the steel beams alone, as
+    ''' SPWALL_Mcapacity gives it; the plain concrete is not counted.
+    ''' </summary>
+    Public Sub SPTC_WALL_Mcapacity(ByVal MyN As Integer, ByRef MyW As WallBeamResults, ByRef ST As Stage, ByRef MyP() As Double, ByRef DS As DesignSection, ByVal FS As Double,
+                                   ByRef MyWsec As Wall, ByRef SC As SoilCodeCase, ByRef UNB As WallUnbracedLengthTemporary)
+        SPWALL_Mcapacity(MyN, MyW, ST, MyP, DS, FS, MyWsec, DS.ProjectInfo, SC, UNB)
+    End Sub
+    ''' <summary>
+    ''' Passes the steel moment capacity Mseg to every node of the wall used in stage MyN, with the
+    ''' section modulus, bending strength and capacity in the report, and the moment stress check
+    ''' against it (10 when the capacity is zero).
+    ''' </summary>
+    Private Sub SetSteelWallMcap(ByVal MyN As Integer, ByRef MyW As WallBeamResults, ByVal Sx As Double, ByVal Fb As Double, ByVal Mseg As Double, ByRef MyI As ProjectInformation)
         For N As Integer = 0 To MyW.Nd
             If MyW.DoNotUseBaseWall(N, MyN) Then Continue For
             MyW.MultL(N, MyN) = Mseg
@@ -142,6 +173,44 @@ Partial Module MOD_Walls
             End If
             MyW.StressCheckM(N, MyN) = MyW.StressCheck(N, MyN)
         Next N
+    End Sub
+    ''' <summary>
+    ''' Combined sheet pile wall (king piles with sheets, no concrete fill counted): RbX * Fy * Sxx
+    ''' of the combined system per unit length, times the wall spacing S.
+    ''' </summary>
+    Public Sub COMBINEDSHEETWALL_Mcapacity(ByVal MyN As Integer, ByRef MyWsec As Wall, ByRef ST As Stage, ByRef MyP() As Double, ByRef DS As DesignSection, ByVal FS As Double,
+                                           ByRef MyW As WallBeamResults, ByRef SC As SoilCodeCase, ByRef UNB As WallUnbracedLengthTemporary, ByRef MyWinst As WallInstance)
+        Dim MyI As ProjectInformation = DS.ProjectInfo
+        Dim Sx As Double = MyWsec.CombinedSheet.Sxx
+        Dim Fb As Double = SteelCodes(DS.MySteelCode).RbX * MyWsec.FySteel
+        Dim Mseg As Double = Sx * Fb * MyI.ConvDX ^ 3 * MyI.ConvE * MyWsec.S
+        SetSteelWallMcap(MyN, MyW, Sx, Fb, Mseg, MyI)
+    End Sub
+    ''' <summary>
+    ''' Steel plate wall: plate of thickness W over the width S with the plate steel's bending
+    ''' strength Fb times RbX, in the units of the plate shear check (VSPsteelPlate_Wall):
+    ''' M = Fb * RbX * ConvFY * (S*ConvLD) * (W*ConvLD)^2 / 6 / ConvLD.
+    ''' </summary>
+    Public Sub STEELPLATEWALL_Mcapacity(ByVal MyN As Integer, ByRef MyW As WallBeamResults, ByRef ST As Stage, ByRef MyP() As Double, ByRef DS As DesignSection, ByVal FS As Double,
+                                        ByRef MyWsec As Wall, ByRef SC As SoilCodeCase, ByRef UNB As WallUnbracedLengthTemporary, ByRef MyWinst As WallInstance)
+        Dim MyI As ProjectInformation = DS.ProjectInfo
+        Dim Sx As Double = (MyWsec.S * MyI.ConvLD) * (MyWsec.W * MyI.ConvLD) ^ 2 / 6
+        Dim Fb As Double = MOD_3D_Project.Project3D.Steel(MyWsec.SteelMatIndex).Fb * SteelCodes(DS.SteelCodeIndex).RbX
+        Dim Mseg As Double = Fb * MyI.ConvFY * Sx / MyI.ConvLD
+        SetSteelWallMcap(MyN, MyW, Sx, Fb, Mseg, MyI)
+    End Sub
+    ''' <summary>
+    ''' Timber sheet wall: boards of thickness W over the width S with the timber's bending
+    ''' strength Fb, in the units of the timber shear check (VSPtimber_Wall):
+    ''' M = Fb * ConvFY * (S*ConvLD) * (W*ConvLD)^2 / 6 / ConvLD.
+    ''' </summary>
+    Public Sub TIMBERSHEETWALL_Mcapacity(ByVal MyN As Integer, ByRef MyW As WallBeamResults, ByRef ST As Stage, ByRef MyP() As Double, ByRef DS As DesignSection, ByVal FS As Double,
+                                         ByRef MyWsec As Wall, ByRef P3 As Project3D_Deep, ByRef UNB As WallUnbracedLengthTemporary)
+        Dim MyI As ProjectInformation = DS.ProjectInfo
+        Dim Sx As Double = (MyWsec.S * MyI.ConvLD) * (MyWsec.W * MyI.ConvLD) ^ 2 / 6
+        Dim Fb As Double = P3.Timber(MyWsec.TimberMatIndex).Fb
+        Dim Mseg As Double = Fb * MyI.ConvFY * Sx / MyI.ConvLD
+        SetSteelWallMcap(MyN, MyW, Sx, Fb, Mseg, MyI)
     End Sub
     Public Sub Mcapacity_PlainWall(ByRef MyN As Integer, ByRef MyW As WallBeamResults, ByRef MyU As Integer, ByRef MyI As ProjectInformation, ByRef MyWsec As Wall, ByRef MyXML As MyXML_Result)
         Try
