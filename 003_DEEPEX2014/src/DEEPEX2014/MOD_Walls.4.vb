@@ -111,7 +111,7 @@ Partial Module MOD_Walls
     End Sub
     ''' <summary>
     ''' Steel sheet pile wall: RbX * Fy * Sxx of the sheet per unit length (the plastic modulus
-    ''' when the project uses it for sheet piles), in project units as Sxx * Fy * ConvDX^3 * ConvE,
+    ''' when the project uses it for sheet piles), in moment units as Sxx * Fy * ConvFY / ConvLD (as for the filled steel beams),
     ''' times the wall spacing S at every node, with the moment stress check against it (10 when
     ''' the capacity is zero). The caller divides by the wall factor for strength codes.
     ''' </summary>
@@ -124,12 +124,12 @@ Partial Module MOD_Walls
             If Sx <= 0 Then Sx = SheetPilePlasticSectionModulus(MyWsec.Sheet, MyI)
         End If
         Dim Fb As Double = SteelCodes(DS.MySteelCode).RbX * MyWsec.FySteel
-        Dim Mseg As Double = Sx * Fb * MyI.ConvDX ^ 3 * MyI.ConvE * MyWsec.S
+        Dim Mseg As Double = Sx * Fb * MyI.ConvFY / MyI.ConvLD * MyWsec.S
         SetSteelWallMcap(MyN, MyW, Sx, Fb, Mseg, MyI)
     End Sub
     ''' <summary>
     ''' Steel soldier pile (no concrete reinforcement): RbX * Fy * Sxx of the pile beam (two
-    ''' channels when UseDoubleChannel), in project units as Sxx * Fy * ConvDX^3 * ConvE, per
+    ''' channels when UseDoubleChannel), in moment units as Sxx * Fy * ConvFY / ConvLD (as for the filled steel beams), per
     ''' pile at every node, with the moment stress check against it (10 when the capacity is
     ''' zero). The caller divides by the wall factor for strength codes.
     ''' </summary>
@@ -138,7 +138,7 @@ Partial Module MOD_Walls
         Dim Sx As Double = MyWsec.Beam.Sxx
         If MyWsec.UseDoubleChannel Then Sx *= 2
         Dim Fb As Double = SteelCodes(DS.MySteelCode).RbX * MyWsec.FySteel
-        Dim Mseg As Double = Sx * Fb * MyI.ConvDX ^ 3 * MyI.ConvE
+        Dim Mseg As Double = Sx * Fb * MyI.ConvFY / MyI.ConvLD
         SetSteelWallMcap(MyN, MyW, Sx, Fb, Mseg, MyI)
     End Sub
     ''' <summary>
@@ -151,7 +151,7 @@ Partial Module MOD_Walls
         SPWALL_Mcapacity(MyN, MyW, ST, MyP, DS, FS, MyWsec, DS.ProjectInfo, SC, UNB)
     End Sub
     ''' <summary>
-    ''' Passes the steel moment capacity Mseg to every node of the wall used in stage MyN, with the
+    ''' Passes the moment capacity Mseg to every node of the wall used in stage MyN, with the
     ''' section modulus, bending strength and capacity in the report, and the moment stress check
     ''' against it (10 when the capacity is zero).
     ''' </summary>
@@ -183,7 +183,7 @@ Partial Module MOD_Walls
         Dim MyI As ProjectInformation = DS.ProjectInfo
         Dim Sx As Double = MyWsec.CombinedSheet.Sxx
         Dim Fb As Double = SteelCodes(DS.MySteelCode).RbX * MyWsec.FySteel
-        Dim Mseg As Double = Sx * Fb * MyI.ConvDX ^ 3 * MyI.ConvE * MyWsec.S
+        Dim Mseg As Double = Sx * Fb * MyI.ConvFY / MyI.ConvLD * MyWsec.S
         SetSteelWallMcap(MyN, MyW, Sx, Fb, Mseg, MyI)
     End Sub
     ''' <summary>
@@ -211,6 +211,46 @@ Partial Module MOD_Walls
         Dim Fb As Double = P3.Timber(MyWsec.TimberMatIndex).Fb
         Dim Mseg As Double = Fb * MyI.ConvFY * Sx / MyI.ConvLD
         SetSteelWallMcap(MyN, MyW, Sx, Fb, Mseg, MyI)
+    End Sub
+    ''' <summary>
+    ''' Timber soldier piles: a round pile of diameter W (class 33) or, with IsRect, a rectangular
+    ''' timber section W deep over the width S (class 42), with the timber's bending strength Fb,
+    ''' in the units of the timber shear check (VSPtimber_Wall).
+    ''' </summary>
+    Public Sub SPWALLtimber_Mcapacity(ByVal MyN As Integer, ByRef MyW As WallBeamResults, ByRef ST As Stage, ByRef MyP() As Double, ByRef DS As DesignSection, ByVal FS As Double,
+                                      ByRef MyWsec As Wall, ByRef P3 As Project3D_Deep, ByVal IsRect As Boolean, ByRef UNB As WallUnbracedLengthTemporary)
+        Dim MyI As ProjectInformation = DS.ProjectInfo
+        Dim Sx As Double = Math.PI * (MyWsec.W * MyI.ConvLD) ^ 3 / 32
+        If IsRect Then Sx = (MyWsec.S * MyI.ConvLD) * (MyWsec.W * MyI.ConvLD) ^ 2 / 6
+        Dim Fb As Double = P3.Timber(MyWsec.TimberMatIndex).Fb
+        Dim Mseg As Double = Fb * MyI.ConvFY * Sx / MyI.ConvLD
+        SetSteelWallMcap(MyN, MyW, Sx, Fb, Mseg, MyI)
+    End Sub
+    ''' <summary>
+    ''' Unreinforced secant wall with steel beams in the primary piles and reinforced secondary
+    ''' piles: the secondary piles are rated by SecantPile_2ndReinf_Mcapacity and the steel beams
+    ''' (RbX * Fy * Sxx, divided by FS as that routine divides its own) are added to both
+    ''' capacities; the moment stress check is then taken against the sum.
+    ''' </summary>
+    Public Sub SECANT_BEAM_REINF_WALL_Mcapacity(ByVal MyN As Integer, ByRef MyW As WallBeamResults, ByRef ST As Stage, ByRef MyP() As Double, ByRef DS As DesignSection, ByVal FS As Double,
+                                                ByRef MCONC() As StructuralMaterial, ByRef MREB() As StructuralMaterial, ByRef CC As ConcreteCode, ByRef MyWsec As Wall, ByRef PHI_GFRP As Double,
+                                                ByRef P3 As Project3D_Deep, ByRef UNB As WallUnbracedLengthTemporary)
+        Dim MyI As ProjectInformation = DS.ProjectInfo
+        SecantPile_2ndReinf_Mcapacity(MyN, MyW, MyP, MCONC, MREB, DS, CC, FS, MyWsec, PHI_GFRP, P3)
+        Dim Mbeam As Double = MyWsec.Beam.Sxx * SteelCodes(DS.MySteelCode).RbX * MyWsec.FySteel * MyI.ConvFY / MyI.ConvLD / FS
+        For N As Integer = 0 To MyW.Nd
+            If MyW.DoNotUseBaseWall(N, MyN) Then Continue For
+            MyW.MultL(N, MyN) += Mbeam
+            MyW.MultR(N, MyN) += Mbeam
+            MyW.MyXML(N, MyN).Add_SimpleEqual("M", "cap.beam", Math.Round(Mbeam, MyI.RoundM), MyI.UnitM)
+            Dim Mcap As Double = Math.Min(MyW.MultL(N, MyN), MyW.MultR(N, MyN))
+            If Mcap > 0 Then
+                MyW.StressCheckM(N, MyN) = Math.Abs(MyW.M(N, MyN)) / Mcap
+            Else
+                MyW.StressCheckM(N, MyN) = 10
+            End If
+            MyW.StressCheck(N, MyN) = Math.Max(MyW.StressCheck(N, MyN), MyW.StressCheckM(N, MyN))
+        Next N
     End Sub
     Public Sub Mcapacity_PlainWall(ByRef MyN As Integer, ByRef MyW As WallBeamResults, ByRef MyU As Integer, ByRef MyI As ProjectInformation, ByRef MyWsec As Wall, ByRef MyXML As MyXML_Result)
         Try
