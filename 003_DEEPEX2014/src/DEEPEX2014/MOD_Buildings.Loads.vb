@@ -96,8 +96,7 @@ Partial Module MOD_Buildings
         ''' beam when there is one at this stage, else half to each corner support.
         ''' </summary>
         Private Sub LoadFloorEdge(ByVal MyN As Integer, ByRef F As Floor, ByVal e As Integer, ByVal q As Double)
-            Dim sF As Integer = Math.Min(MyN, F.HasBeam.GetUpperBound(1))
-            If Beams IsNot Nothing AndAlso F.HasBeam(e, sF) Then
+            If Beams IsNot Nothing AndAlso F.HasBeam IsNot Nothing AndAlso F.HasBeam(e, Math.Min(MyN, F.HasBeam.GetUpperBound(1))) Then
                 Dim b As Integer = F.BeamIndex(e)
                 If b >= 0 AndAlso b <= Beams.GetUpperBound(0) AndAlso Beams(b) IsNot Nothing Then
                     Beams(b).R1z(MyN) += q / 2

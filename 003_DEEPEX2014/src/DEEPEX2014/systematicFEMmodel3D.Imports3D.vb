@@ -23,7 +23,7 @@ Partial Public Class systematicFEMmodel3D
         For Each B In project.Buildings
             If B.Foot Is Nothing Then Continue For
             If B.IsWithinBoxLimits(project.FEM3D_modelproperties.XMIN, project.FEM3D_modelproperties.XMAX, project.FEM3D_modelproperties.YMIN, project.FEM3D_modelproperties.YMAX) Then
-                B.Calc_LoadsGenMat(project, Nstages, project.GeneralInfo)
+                B.Calc_LoadsGenMat(project, B.IsActive.GetUpperBound(0), project.GeneralInfo)
             End If
         Next
     End Sub
@@ -195,7 +195,7 @@ Partial Public Class systematicFEMmodel3D
         Dim scalingLength = GI.ConvDX ^ 2
         Dim scalingArea = GI.ConvDX
         Dim g As Double
-        If GI.UnitSystem = UnitSystem.SI Then g = 1.0 / (GI.ConvDX ^ 2) Else g = GI.ConvE
+        If GI.UnitSystem = MOD_3D_Project.ENUM_3D_UnitSystem.SI Then g = 1.0 / (GI.ConvDX ^ 2) Else g = GI.ConvE
         For Each section As Lsection In p.MyPile.MyPile.Li
             Dim parentSec As ParentSection = CType(MOD_3D_Project.Project3D.NonHelicalSections(section.NonHelicalIndex), ParentSection)
             Dim datosZi As ElasticSection = parentSec.getElasticSection(0, scalingLength, scalingArea, g, scalingE, False, 0, 0)
