@@ -10,18 +10,17 @@ STRICT_TESTS=(
   004_ValriLixProjections/tests/ValriLix.Projections.Tests.csproj
   002_FEMengine/tests/FEMengine.Tests.vbproj
   libs.Tests/Libs.Tests.csproj
+  003_DEEPEX2014/tests/App.Tests.vbproj
 )
 STRICT_BUILD=(stubs/*/*.csproj dxSectionTriangulator/*.csproj YieldPointLink/*.csproj)
-APART=(
-  003_DEEPEX2014/src/App.vbproj
-)
+APART=()
 VBDIAG=../shared/vbdiag/vbdiag
 status=0; passed=0; failed=0
 for p in "${STRICT_BUILD[@]}"; do
   echo "== build: $p"
   dotnet build "$p" -nologo -v q -clp:ErrorsOnly || { status=1; failed=$((failed + 1)); }
 done
-for p in "${APART[@]}"; do
+for p in "${APART[@]+"${APART[@]}"}"; do
   echo "== not yet in the strict build: $p"
   # vbdiag skips compiling, so the projects that it references are built first
   dotnet msbuild "$p" -restore -t:ResolveProjectReferences -nologo -v q >/dev/null 2>&1 || echo "(a referenced project failed to build)"
