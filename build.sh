@@ -29,9 +29,13 @@ done
 for t in "${STRICT_TESTS[@]}"; do
   echo "== build and test: $t"
   log=$(mktemp)
-  xvfb-run -a dotnet test "$t" -nologo 2>&1 | tee "$log"
-  rc=${PIPESTATUS[0]}
-  line=$(grep -E '^(Passed|Failed)!' "$log" | tail -n 1)
+  # Mono's test host now and then crashes on its first start; a run with no summary is tried once more
+  for attempt in 1 2; do
+    xvfb-run -a dotnet test "$t" -nologo 2>&1 | tee "$log"
+    rc=${PIPESTATUS[0]}
+    line=$(grep -E '^(Passed|Failed)!' "$log" | tail -n 1)
+    [ -n "$line" ] && break
+  done
   p=$(sed -nE 's/.*Passed: *([0-9]+).*/\1/p' <<<"$line"); f=$(sed -nE 's/.*Failed: *([0-9]+).*/\1/p' <<<"$line")
   passed=$((passed + ${p:-0})); failed=$((failed + ${f:-0}))
   if [ "$rc" -ne 0 ] || [ -z "$line" ]; then status=1; [ -z "$line" ] && failed=$((failed + 1)); fi
