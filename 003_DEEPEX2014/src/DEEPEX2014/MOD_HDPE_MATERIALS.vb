@@ -407,10 +407,10 @@ Public Module MOD_HDPE_MATERIALS
                     'interpolate between the two points
                     Dim NP As New HDPE_MaterialPoint
                     NP.Temperature = Temp
-                    NP.Fb = Mod_Math.Find_VALinBetweenX(Temp, PT.Item(I - 1).Temperature, PT.Item(I).Temperature, PT.Item(I - 1).Fb, PT.Item(I).Fb)
-                    NP.Ft = Mod_Math.Find_VALinBetweenX(Temp, PT.Item(I - 1).Temperature, PT.Item(I).Temperature, PT.Item(I - 1).Ft, PT.Item(I).Ft)
-                    NP.Fv = Mod_Math.Find_VALinBetweenX(Temp, PT.Item(I - 1).Temperature, PT.Item(I).Temperature, PT.Item(I - 1).Fv, PT.Item(I).Fv)
-                    NP.E = Mod_Math.Find_VALinBetweenX(Temp, PT.Item(I - 1).Temperature, PT.Item(I).Temperature, PT.Item(I - 1).E, PT.Item(I).E)
+                    NP.Fb = Mod_Math.Find_VALinBetweenX(Temp, PT.Item(I - 1).Temperature, PT.Item(I - 1).Fb, PT.Item(I).Temperature, PT.Item(I).Fb)
+                    NP.Ft = Mod_Math.Find_VALinBetweenX(Temp, PT.Item(I - 1).Temperature, PT.Item(I - 1).Ft, PT.Item(I).Temperature, PT.Item(I).Ft)
+                    NP.Fv = Mod_Math.Find_VALinBetweenX(Temp, PT.Item(I - 1).Temperature, PT.Item(I - 1).Fv, PT.Item(I).Temperature, PT.Item(I).Fv)
+                    NP.E = Mod_Math.Find_VALinBetweenX(Temp, PT.Item(I - 1).Temperature, PT.Item(I - 1).E, PT.Item(I).Temperature, PT.Item(I).E)
                     Return NP 'return the material property result
                 End If
             Next
@@ -442,7 +442,7 @@ Public Module MOD_HDPE_MATERIALS
                     'interpolate between the two points
                     Dim NP As New ElasticityVsTime
                     NP.T = Date.FromOADate(TimeOAdate)
-                    NP.E = Mod_Math.Find_VALinBetweenX(TimeOAdate, ET.Item(I - 1).T.ToOADate, ET.Item(I).T.ToOADate, ET.Item(I - 1).E, ET.Item(I).E)
+                    NP.E = Mod_Math.Find_VALinBetweenX(TimeOAdate, ET.Item(I - 1).T.ToOADate, ET.Item(I - 1).E, ET.Item(I).T.ToOADate, ET.Item(I).E)
                     Return NP 'return the material property result
                 End If
             Next

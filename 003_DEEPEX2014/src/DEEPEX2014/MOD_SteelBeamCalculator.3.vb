@@ -220,7 +220,7 @@ Partial Module MOD_SteelBeamCalculator
                 If MyS.WebIsCompact <= 1 And MyS.FlangeIsCompact <= 1 Then
                     ' Cc is the kL/r that separates inelastic from elastic buckling. For E = 29000
                     ' and Fy = 36, Cc = (2*9.8696*29000/36)^0.5, about 126.1.
-                    Cc = (2 * Mod_Math.GREEK_PI ^ 2 * MyS.E / MyS.Fy) ^ 0.5
+                    Cc = (2 * Math.PI ^ 2 * MyS.E / MyS.Fy) ^ 0.5
                     MyStr = "Cc= (2 x " & Mod_Math.GREEK_PI & "^2 x E/Fy)^0.5 = " & Math.Round(Cc, 3)
                     MyCalc.Add("<row><c><x v='" & MyStr & "'/></c></row>")
 
@@ -237,7 +237,7 @@ Partial Module MOD_SteelBeamCalculator
                     Else
                         MyStr = "kL/r greater than Cc, equation E2-2 applies for allowable compression."
                         MyCalc.Add("<row><c><x v='" & MyStr & "'/></c></row>")
-                        Fa_allow = 12 * Mod_Math.GREEK_PI ^ 2 * MyS.E / (23 * Klr ^ 2)
+                        Fa_allow = 12 * Math.PI ^ 2 * MyS.E / (23 * Klr ^ 2)
                         MyStr = "Fa= 12 " & Mod_Math.GREEK_PI & "^2 E/[23 (kL/r)^2]= " & Math.Round(Fa_allow, 2) & "ksi"
                         MyCalc.Add("<row><c><x v='" & MyStr & "'/></c></row>")
                         MyEQ = "ASD E2-2"
@@ -253,7 +253,7 @@ Partial Module MOD_SteelBeamCalculator
                     ' depth D - 2k over tw. The result is then bounded by the elastic column
                     ' stress Fe.
                     Fa_allow = kc * (9.869604401089358 * MyS.E * n ^ 0.5 / (12 * (1 - v ^ 2) * ((MyS.D - 2 * MyS.k) / MyS.tw) ^ 2))
-                    Fe = (12 * Mod_Math.GREEK_PI ^ 2 * MyS.E / (23 * Klr ^ 2))
+                    Fe = (12 * Math.PI ^ 2 * MyS.E / (23 * Klr ^ 2))
 
                     MyStr = "Fa= kc " & Mod_Math.GREEK_PI & "^2 x n^0.5/[12 x (1-v^2) x ((D-2k)/tw)^2]= " & Math.Round(Fa_allow, 2) & "ksi"
                     MyCalc.Add("<row><c><x v='" & MyStr & "'/></c></row>")
@@ -271,7 +271,7 @@ Partial Module MOD_SteelBeamCalculator
             If MyS.Type = 1 Or MyS.Type = 2 Then
                 If MyS.WebIsCompact <= 1 Then
 
-                    Cc = (2 * Mod_Math.GREEK_PI ^ 2 * MyS.E / MyS.Fy) ^ 0.5
+                    Cc = (2 * Math.PI ^ 2 * MyS.E / MyS.Fy) ^ 0.5
                     MyStr = "Cc= (2 x " & Mod_Math.GREEK_PI & "^2 x E/Fy)^0.5 = " & Math.Round(Cc, 3)
                     MyCalc.Add("<row><c><x v='" & MyStr & "'/></c></row>")
 
@@ -286,7 +286,7 @@ Partial Module MOD_SteelBeamCalculator
                     Else
                         MyStr = "kL/r greater than Cc, equation E2-2 applies for allowable compression."
                         MyCalc.Add("<row><c><x v='" & MyStr & "'/></c></row>")
-                        Fa_allow = 12 * Mod_Math.GREEK_PI ^ 2 * MyS.E / (23 * Klr ^ 2)
+                        Fa_allow = 12 * Math.PI ^ 2 * MyS.E / (23 * Klr ^ 2)
                         MyStr = "Fa= 12 " & Mod_Math.GREEK_PI & "^2 E/[23 (kL/r)^2]= " & Math.Round(Fa_allow, 2) & "ksi"
                         MyCalc.Add("<row><c><x v='" & MyStr & "'/></c></row>")
                         MyEQ = "ASD E2-2"
@@ -300,7 +300,7 @@ Partial Module MOD_SteelBeamCalculator
 
                     ' Pipes and hollow sections use (D - 2 tP)/tP for the plate slenderness.
                     Fa_allow = kc * (9.869604401089358 * MyS.E * n ^ 0.5 / (12 * (1 - v ^ 2) * ((MyS.D - 2 * MyS.tP) / MyS.tP) ^ 2))
-                    Fe = (12 * Mod_Math.GREEK_PI ^ 2 * MyS.E / (23 * Klr ^ 2))
+                    Fe = (12 * Math.PI ^ 2 * MyS.E / (23 * Klr ^ 2))
 
                     MyStr = "Fa= kc " & Mod_Math.GREEK_PI & "^2 x n^0.5/[12 x (1-v^2) x ((D-2 tp)/tp)^2]= " & Math.Round(Fa_allow, 2) & "ksi"
                     MyCalc.Add("<row><c><x v='" & MyStr & "'/></c></row>")
@@ -368,14 +368,14 @@ Partial Module MOD_SteelBeamCalculator
                     ' As Kx*Lx approaches 0, Fex grows without bound and 1 - fa/Fex tends to 1, so
                     ' the amplification disappears. With Kx*Lx exactly 0, the Double division
                     ' yields Infinity, not an exception.
-                    Fex = (12 * Mod_Math.GREEK_PI ^ 2 * MyS.E / (23 * (MyB.Kx * MyB.Lx * 12 / MyS.rX) ^ 2))
+                    Fex = (12 * Math.PI ^ 2 * MyS.E / (23 * (MyB.Kx * MyB.Lx * 12 / MyS.rX) ^ 2))
                     ' The amplified ratio assumes fa < Fex; at fa = Fex the denominator is zero.
                     ratbx = MyB.CmX * fbx / ((1 - fa / Fex) * MyB.Fbx)
                     MyStr = "Fex= 12 " & Mod_Math.GREEK_PI & "^2 E/[23 (Kx Lx/rx)^2]= " & Math.Round(Fex, 2) & "ksi"
                     MyCalc.Add("<row><c><x v='" & MyStr & "'/></c></row>")
 
 
-                    Fey = 12 * Mod_Math.GREEK_PI ^ 2 * MyS.E / (23 * (MyB.Ky * MyB.Ly * 12 / MyS.rY) ^ 2)
+                    Fey = 12 * Math.PI ^ 2 * MyS.E / (23 * (MyB.Ky * MyB.Ly * 12 / MyS.rY) ^ 2)
                     ratby = MyB.CmY * fby / ((1 - fa / Fey) * MyB.Fby)
                     MyStr = "Fey= 12 " & Mod_Math.GREEK_PI & "^2 E/[23 (Ky Ly/ry)^2]= " & Math.Round(Fey, 2) & "ksi"
                     MyCalc.Add("<row><c><x v='" & MyStr & "'/></c></row>")
@@ -425,12 +425,12 @@ Partial Module MOD_SteelBeamCalculator
                     MyStr = "fa/Fa smaller than 0.15, equation H1-3 is permitted."
                     MyCalc.Add("<row><c><x v='" & MyStr & "'/></c></row>")
 
-                    Fex = 12 * Mod_Math.GREEK_PI ^ 2 * MyS.E / (23 * (MyB.Kx * MyB.Lx * 12 / MyS.rX) ^ 2)
+                    Fex = 12 * Math.PI ^ 2 * MyS.E / (23 * (MyB.Kx * MyB.Lx * 12 / MyS.rX) ^ 2)
                     ratbx = MyB.CmX * fbx / ((1 - fa / Fex) * MyB.Fbx)
                     MyStr = "Fex= 12 " & Mod_Math.GREEK_PI & "^2 E/[23 (Kx Lx/rx)^2]= " & Math.Round(Fex, 2) & "ksi"
                     MyCalc.Add("<row><c><x v='" & MyStr & "'/></c></row>")
 
-                    Fey = 12 * Mod_Math.GREEK_PI ^ 2 * MyS.E / (23 * (MyB.Ky * MyB.Ly * 12 / MyS.rY) ^ 2)
+                    Fey = 12 * Math.PI ^ 2 * MyS.E / (23 * (MyB.Ky * MyB.Ly * 12 / MyS.rY) ^ 2)
                     ratby = MyB.CmY * fby / ((1 - fa / Fey) * MyB.Fby)
                     MyStr = "Fey= 12 " & Mod_Math.GREEK_PI & "^2 E/[23 (Ky Ly/ry)^2]= " & Math.Round(Fey, 2) & "ksi"
                     MyCalc.Add("<row><c><x v='" & MyStr & "'/></c></row>")
