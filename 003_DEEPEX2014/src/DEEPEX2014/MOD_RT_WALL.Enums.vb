@@ -49,7 +49,8 @@ Partial Module MOD_RT_WALL
         HELICAL_PILE
     End Enum
     Public Enum RT_Type
-        Segmental
+        ' RT_Wall.Type of a segmental wall: the code tests R.Type = 14 for it
+        Segmental = 14
     End Enum
     Public Enum RT_General_WallType
         CantilieverWall
