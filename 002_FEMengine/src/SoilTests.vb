@@ -37,6 +37,9 @@ Public Class SoilTest
     Sub RunTriaxial3Dtest(ByRef deA As Double, ByRef N As Integer, ByRef deAur As Double, ByRef Nur As Integer)
         'create the stress state at rest
         MaterialModel.imposeStressState3D({Pradial, Pradial, Pradial, 0, 0, 0})
+        ' ev records the volume change from the state at rest.
+        Dim etot0() As Double = MaterialModel.getetot
+        Dim eprincbi As Double = etot0(0) + etot0(1) + etot0(2)
         'en cargas
         For j As Integer = 1 To N
             'Newtons loop
@@ -79,7 +82,6 @@ Public Class SoilTest
             'pour trouver le q
             Dim Stressb() As Double = MaterialModel.getStress
             Dim etotb() As Double = MaterialModel.getetot
-            Dim eprincbi As Double = etotb(0) + etotb(1) + etotb(2)
 
             'enregistrement des variables d'interet
             s_axial.Add(Stressb(0))
