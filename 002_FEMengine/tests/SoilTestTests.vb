@@ -19,4 +19,20 @@ Public Class SoilTestTests
         Assert.Equal(-234.641, rows(39)(1), 3)
         Assert.Equal(rows(30)(2), rows(39)(2), 9)
     End Sub
+
+    ''' The window's DM04 triaxial example (Main.ExampleDM04): a drained triaxial test on loose sand from 100 kPa.
+    ''' The deviator rises while the sample contracts, up to the critical state: q = M p (M = 1.25,
+    ''' p = 100 + q/3) and the void ratio on the critical line ec = 0.934 - 0.019 (p/pat)^0.7.
+    <Fact>
+    Public Sub DM04TriaxialExampleEndsAtCriticalState()
+        Dim soil As New DM04Opt(1, 125.0, 0.05, 1.25, 0.05, 15.0, 2.1, 0.704, 0.93, 0.987, 0.019, 0.934, 0.7, 1.25, 0.0)
+        Dim T As New SoilTest(soil, -100)
+        T.RunTriaxial3Dtest(0.0025, 200, 0, 0)
+        For i = 1 To T.q.Count - 1
+            Assert.True(T.q(i) < T.q(i - 1) AndAlso T.ev(i) < T.ev(i - 1))
+        Next
+        Dim q As Double = -T.q.Last(), p As Double = 100 + q / 3
+        Assert.Equal(1.25, q / p, 2)
+        Assert.Equal(0.934 - 0.019 * (p / 101.325) ^ 0.7, soil.getVoidRatio(), 3)
+    End Sub
 End Class
