@@ -753,7 +753,7 @@ Class NLcircularTunnel
         ' The call blocks until the solver exits. Results are read only after this returns.
         exproc.WaitForExit()
 
-        Dim exitcode As Integer = exproc.ExitCode
+        Dim exitcode As Integer = exproc.ExitCode << 24 >> 24 ' the engine's code, read back as the signed byte a process status is on Linux (its -1 arrives as 255)
         Select Case exitcode
             Case -1
             Case Else

@@ -315,7 +315,7 @@ Partial Friend Class systematicInteractor
         ' A Process that was started is waited on here without a timeout, so the caller is blocked
         ' until FEMengine.exe exits. The exit code drives the stage flags below.
         femProcess.WaitForExit()
-        Dim errcode As Integer = femProcess.ExitCode
+        Dim errcode As Integer = femProcess.ExitCode << 24 >> 24 ' the engine's code, read back as the signed byte a process status is on Linux (its -1 arrives as 255)
         ' An exit code of -1 marks every stage of every wall as calculated with results. Any other
         ' code n marks stages 0 to n-2 as calculated and stage n-1 as not calculated, yet
         ' FEM_ResultsAvailable is still set True for stage n-1.

@@ -31,7 +31,7 @@ Class SystematicTunnel2Dspring
         ' This blocks the calling thread until the solver exits, and ExitCode can be read only
         ' after that.
         pr.WaitForExit()
-        Dim sflag As Integer = pr.ExitCode
+        Dim sflag As Integer = pr.ExitCode << 24 >> 24 ' the engine's code, read back as the signed byte a process status is on Linux (its -1 arrives as 255)
 
 
         If sflag = -1 Then

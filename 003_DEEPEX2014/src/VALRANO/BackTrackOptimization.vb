@@ -323,7 +323,7 @@ Class BackTrackOptimization
         pinf.WindowStyle = ProcessWindowStyle.Normal
         Dim pr As Process = System.Diagnostics.Process.Start(pinf)
         pr.WaitForExit()
-        Return pr.ExitCode
+        Return pr.ExitCode << 24 >> 24 ' the engine's code, read back as the signed byte a process status is on Linux (its -1 arrives as 255)
 
     End Function
 
