@@ -46,13 +46,14 @@ Public Class FEsoilzoneVolume3D
     End Sub
 
     ''' <summary>
-    ''' Writes the material change of the zone's elements for stage stg; soil materials are
-    ''' numbered from 1 as in the element lines.
+    ''' Writes the material change of the zone's elements for stage stg. SoilIndex is the soil's
+    ''' index in the project soils, which is its material number (recordMaterials; a layer's
+    ''' elements write matid + 1 = that index), as the zone's body load and colour read it.
     ''' </summary>
     Public Sub recordStage(ByRef outputFile As IO.StreamWriter, ByVal stg As Integer, ByVal DisableStruct As Boolean)
         If Not MatChange(stg) Then Exit Sub
         For Each e As FEquadTetrahedral3D In volume.volumeElements
-            outputFile.WriteLine("changeElementMaterial " & e.eleId & " " & SoilIndex(stg) + 1)
+            outputFile.WriteLine("changeElementMaterial " & e.eleId & " " & SoilIndex(stg))
         Next
     End Sub
 

@@ -758,7 +758,9 @@ Public Class Gmsh3D
         psi.FileName = meshDir & "\gmsh.exe"
         ' An order of 2 makes gmsh write the quadratic element types 9 and 11 that ReadMesh reads.
         psi.Arguments = "MeshInput.geo -3 -order " & meshorder & " -o MeshOutput.msh"
-        psi.WorkingDirectory = meshDir
+        ' The folder globals end in "\" (GMSH3Ddirectory); under Mono a working directory with a
+        ' trailing backslash is not entered, and gmsh finds no MeshInput.geo.
+        psi.WorkingDirectory = meshDir.TrimEnd("\"c)
         psi.WindowStyle = ProcessWindowStyle.Normal
         Dim p As Process = Process.Start(psi)
 
@@ -769,7 +771,7 @@ Public Class Gmsh3D
         Dim psi As ProcessStartInfo = New ProcessStartInfo
         psi.FileName = meshDir & "\gmsh.exe"
         psi.Arguments = "MeshInput.geo -2 -order " & meshorder & " -o MeshOutput.msh"
-        psi.WorkingDirectory = meshDir
+        psi.WorkingDirectory = meshDir.TrimEnd("\"c)
         psi.WindowStyle = ProcessWindowStyle.Normal
         Dim p As Process = Process.Start(psi)
 
