@@ -179,6 +179,40 @@ Public Class FEModel3DTests
     End Sub
 
     <Fact>
+    Public Sub SettlementAtAPointSumsTheNearestSoilNodesStagesSinceTheLastReset()
+        ' Soil nodes 1 (0, 0) and 2 (10, 0); stage 0 resets the displacements, so stage 2 sums
+        ' OUTdisp2 and OUTdisp3 (ux uz per node): at (2, 0.5), nearest node 1, the settlement is
+        ' -(-0.01 - 0.003) = 0.013; at (9, 0), node 2, -(-0.02 - 0.004) = 0.024. OUTdisp1 (-0.5,
+        ' -0.7) is before the reset.
+        Dim DS As New DesignSection With {.UseCustomLineMode = True}
+        DS.ProjectInfo.ConvLD = 1
+        DS.Staging.Add(New StageHolder)
+        For i = 0 To 2 : DS.Staging(0).S.Add(New Stage) : Next
+        DS.Staging(0).S(0).FE_resetdisps = True
+        ' the built-in soil codes, which the program loads at its start: one neutral case
+        Dim codes = MOD_SoilCodes.SoilCodes, code As New MOD_SoilCodes.General_SoilCode
+        code.ResetCases(0)
+        MOD_SoilCodes.SoilCodes = {code}
+        Dim sys As systematicInteractor
+        Try
+            sys = New systematicInteractor(DS, New List(Of MODsoils.Soil), 0, 0.0, 10.0, -10.0, 0.0)
+        Finally
+            MOD_SoilCodes.SoilCodes = codes
+        End Try
+        sys.Nodes.Add(New FENode(1, 0.0, 0.0, 2)) : sys.Nodes.Add(New FENode(2, 10.0, 0.0, 2))
+        sys.SoilNodeNum = 2
+        Dim url = IO.Path.Combine(IO.Path.GetTempPath(), "i9a_OUTdisp")
+        IO.Directory.CreateDirectory(url)
+        IO.File.WriteAllLines(url & "/OUTdisp1.txt", {"0 -0.5", "0 -0.7"})
+        IO.File.WriteAllLines(url & "/OUTdisp2.txt", {"0.1 -0.01", "0 -0.02"})
+        IO.File.WriteAllLines(url & "/OUTdisp3.txt", {"0 -0.003", "0 -0.004"})
+        Dim du() As Double = Nothing
+        sys.getDuAtSpecificXY(url, 0, 2, New List(Of Double) From {2, 9}, New List(Of Double) From {0.5, 0}, du)
+        Assert.Equal(0.013, du(0), 9)
+        Assert.Equal(0.024, du(1), 9)
+    End Sub
+
+    <Fact>
     Public Sub PileCapSoilStressesAreAveragedAtTheNodesOfTheBricks()
         ' Bricks A (nodes 1-8, sxx 10, szz -4) and B (nodes 5-12, sxx 30, szz -8) share nodes 5-8:
         ' there sxx = (10 + 30) / 2 = 20 and szz = -6; node 1 keeps A's 10, node 12 B's 30.
