@@ -52,6 +52,38 @@ Public Class FEModel3DTests
         Assert.Contains(S.slabNodes, Function(n) n.id = CInt(t(1)))
     End Sub
 
+    ''' <summary>
+    ''' A slab on the triangle (0,0), (2,0), (0,2) at z = 0, modelled from one 6-node mesh
+    ''' triangle with its mid-side nodes: four 3-node shells, elements 1 to 4, nodes 1 to 6.
+    ''' </summary>
+    Private Shared Function QuadTriangleSlab(ByVal isActive() As Boolean) As FEslab3D
+        Dim p As Double(,) = {{0, 0}, {2, 0}, {0, 2}, {1, 0}, {1, 1}, {0, 1}}
+        Dim mesh As New Gmsh3D
+        For i = 0 To 5 : mesh.nodes.Add(New FEnode3D(i + 1, p(i, 0), p(i, 1), 0, 3)) : Next
+        mesh.TriangleQuadElements.Add(New FEquadTriangle3D(mesh.nodes(0), mesh.nodes(1), mesh.nodes(2), mesh.nodes(3), mesh.nodes(4), mesh.nodes(5)))
+        Dim per = mesh.nodes.Take(3).Select(Function(n) New FEnode3D(0, n.x, n.y, 0, 6)).ToList
+        Dim S As New FEslab3D("S2", per, 0.3, 30000000.0, 0.2, 0, 0, isActive, False, {1.0, 0, 0}, {0, 1.0, 0})
+        Dim nid As Integer = 0, eid As Integer = 0
+        S.ConstructModel(mesh, New List(Of FEnode3D), nid, eid, 0.001)
+        Return S
+    End Function
+
+    <Fact>
+    Public Sub SlabElementsUnderAnOpenHoleOrInAnInactiveStageAreSwitchedOff()
+        ' The slab is active in stages 0 and 1, not in 2; an opening over (-0.1..0.5)^2, open from
+        ' stage 1, holds only the corner shell's centroid (1/3, 1/3). Stage 0 writes nothing,
+        ' stage 1 switches off that shell (element 1), stage 2 the 4 shells and the 6 nodes.
+        Dim S = QuadTriangleSlab({True, True, False})
+        GmshDir()
+        S.SlabHoles.Add(New FEslabHole3D({-0.1, 0.5, 0.5, -0.1}, {-0.1, -0.1, 0.5, 0.5}, {0.0, 0, 0, 0}, {False, True}))
+        S.defineActivity(2)
+        Assert.Empty(Lines(Sub(w) S.recordStage(w, 0, False)))
+        Assert.Equal({"EleDeactivate 1"}, Lines(Sub(w) S.recordStage(w, 1, False)))
+        Dim L = Lines(Sub(w) S.recordStage(w, 2, False))
+        Assert.Equal(4, L.Count(Function(t) t.StartsWith("EleDeactivate ")))
+        Assert.Equal(6, L.Count(Function(t) t.StartsWith("NodeDeactivate ")))
+    End Sub
+
     <Fact>
     Public Sub SlabForcesAreTakenPerCornerFromTheEngineLineAndInterpolated()
         ' One 6-node triangle (0,0), (2,0), (0,2) with its mid-side nodes is split into four shells
@@ -60,14 +92,7 @@ Public Class FEModel3DTests
         ' corner takes the point next to it. With M22 = 10 + 6x + 12y at the points, a shell's
         ' value at its centroid is the mean of its corners, i.e. M22 there: corner shell
         ' (0,0)-(1,0)-(0,1) 10 + 6/3 + 12/3 = 16, middle shell (1,0)-(1,1)-(0,1) 10 + 4 + 8 = 22.
-        Dim p As Double(,) = {{0, 0}, {2, 0}, {0, 2}, {1, 0}, {1, 1}, {0, 1}}
-        Dim mesh As New Gmsh3D
-        For i = 0 To 5 : mesh.nodes.Add(New FEnode3D(i + 1, p(i, 0), p(i, 1), 0, 3)) : Next
-        mesh.TriangleQuadElements.Add(New FEquadTriangle3D(mesh.nodes(0), mesh.nodes(1), mesh.nodes(2), mesh.nodes(3), mesh.nodes(4), mesh.nodes(5)))
-        Dim per = mesh.nodes.Take(3).Select(Function(n) New FEnode3D(0, n.x, n.y, 0, 6)).ToList
-        Dim S As New FEslab3D("S2", per, 0.3, 30000000.0, 0.2, 0, 0, {True}, False, {1.0, 0, 0}, {0, 1.0, 0})
-        Dim nid As Integer = 0, eid As Integer = 0
-        S.ConstructModel(mesh, New List(Of FEnode3D), nid, eid, 0.001)
+        Dim S = QuadTriangleSlab({True})
         Assert.Equal(4, S.slabElements.Count)
         Assert.All(S.slabElements, Sub(e) Assert.Equal(0.5, e.area, 9))
 
@@ -201,7 +226,7 @@ Public Class FEModel3DTests
         End Try
         sys.Nodes.Add(New FENode(1, 0.0, 0.0, 2)) : sys.Nodes.Add(New FENode(2, 10.0, 0.0, 2))
         sys.SoilNodeNum = 2
-        Dim url = IO.Path.Combine(IO.Path.GetTempPath(), "i9a_OUTdisp")
+        Dim url = IO.Path.Combine(IO.Path.GetTempPath(), "FEModel3D_OUTdisp")
         IO.Directory.CreateDirectory(url)
         IO.File.WriteAllLines(url & "/OUTdisp1.txt", {"0 -0.5", "0 -0.7"})
         IO.File.WriteAllLines(url & "/OUTdisp2.txt", {"0.1 -0.01", "0 -0.02"})
