@@ -1,9 +1,10 @@
 Imports DEEPEX2014
 
 ''' <summary>
-''' The 3D finite-element model: shells meshed with the model and their forces read back, soil
-''' layer boxes, ballast layers, soil zones, pile cap soil stresses and the frame spring release,
-''' through the program's own callers.
+''' The 3D finite-element model: shells meshed with the model, switched off by stage and their
+''' forces read back, soil layer boxes, ballast layers, soil zones, pile cap soil stresses; and the
+''' 2D model's settlement at given points and the frame spring release, through the program's own
+''' callers.
 ''' </summary>
 Public Class FEModel3DTests
 
@@ -182,7 +183,7 @@ Public Class FEModel3DTests
     <Fact>
     Public Sub SoilZoneTakesTheElementsWhoseCentroidIsInsideInTheStagesItIsActive()
         ' Zone: the prism over the square (0,0)-(2,2) from z = -2 to 0 (meshed by gmsh), active
-        ' from stage 1 with soil 4. Of two linear tetrahedra the one with its centroid at
+        ' from stage 1 with soil 4. Of two tetrahedra the one with its centroid at
         ' (1, 0.875, -1) joins with its 4 corner nodes, the one at (5, 0.875, -1) does not. Stage 0
         ' keeps the soil; stage 1 changes it to material 4, project soil 4 (as its weight and
         ' colour take it).
@@ -191,7 +192,7 @@ Public Class FEModel3DTests
         Dim zone As New FEsoilzoneVolume3D("Z1", vol, {False, True}, {-1, 4})
         Dim mesh As New Gmsh3D
         Dim A = Tet(mesh, {{0.5, 0.5, -1.5}, {1.5, 0.5, -1.5}, {1, 1.5, -1.5}, {1, 1, 0.5}})
-        Dim B = Tet(mesh, {{4.5, 0.5, -1.5}, {5.5, 0.5, -1.5}, {5, 1.5, -1.5}, {5, 1, 0.5}})
+        Tet(mesh, {{4.5, 0.5, -1.5}, {5.5, 0.5, -1.5}, {5, 1.5, -1.5}, {5, 1, 0.5}})
         zone.FindSoilNodesAndElements(mesh.TetraQuadElements)
         Assert.Same(A, Assert.Single(vol.volumeElements))
         Assert.Equal(4, vol.volumeNodes.Count)
