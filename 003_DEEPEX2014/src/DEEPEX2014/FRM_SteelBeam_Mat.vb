@@ -12,7 +12,7 @@ Partial Public Class FRM_SteelBeam_Mat
     Public Sub New()
         InitializeComponent()
         Try
-            UnitFy = Project3D.GeneralInfo.UnitFy
+            UnitFy = If(Project3D.GeneralInfo.UnitFy, UnitFy)
         Catch ex As Exception
         End Try
         LST.Columns(1).Text = "Fy (" & UnitFy & ")"
