@@ -296,6 +296,34 @@ Public Class FormsTests
         IO.Directory.Delete(dir, True)
     End Sub
 
+    <Fact>
+    Public Sub DxfTemplatePickedIsSetUpAndUsedByTheOpenTab()
+        ' FRM_DXFview: init with the four drawing projects and the open tab, ShowDialog; the settings are read after
+        Dim folder = Environment.GetFolderPath(Environment.SpecialFolder.Personal) & "\" & TemporaryFilesDirectory & "DXFtemplates"   ' GetDeepEXDocumentsFolder
+        IO.Directory.CreateDirectory(folder)
+        Dim tpl = IO.Path.Combine(folder, "formstest_" & Guid.NewGuid.ToString("N").Substring(0, 8) & ".dxf")
+        IO.File.WriteAllText(tpl, "0" & vbLf & "EOF" & vbLf)
+        Dim P As New CalnotoCad.classProject("view 1")
+        Dim F As New FRM_DXFtemplates
+        F.init(P, Nothing, Nothing, Nothing, 0, False)
+        Dim tm = OnDialog(Of FRM_DXFtemplates)(
+            Sub(d)
+                Dim l = Ctl(Of ListBox)(d, "LST")
+                l.SelectedItem = IO.Path.GetFileName(tpl)
+                Ctl(Of Button)(d, "BTN_Use").PerformClick()
+                Ctl(Of Button)(d, "BTN_OK").PerformClick()
+            End Sub)
+        Assert.Equal(DialogResult.OK, F.ShowDialog())
+        tm.Dispose()
+        Dim S As Object = P.GetType.GetField("settings", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(P)
+        Assert.True(S.settingUseTemplate)
+        Assert.Equal(IO.Path.GetFileNameWithoutExtension(tpl), S.settingTemplateName)
+        Assert.True(IO.File.Exists(tpl & ".xml"))   ' set up: its settings saved beside it
+        F.Dispose()
+        IO.File.Delete(tpl & ".xml")
+        IO.File.Delete(tpl)
+    End Sub
+
     ''' <summary>
     ''' Every form and user control of the program with a parameterless constructor is built;
     ''' only a missing resource counts (no .resx embedded under the name the form asks for, or a
