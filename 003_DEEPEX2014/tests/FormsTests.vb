@@ -324,6 +324,41 @@ Public Class FormsTests
         IO.File.Delete(tpl)
     End Sub
 
+    <Fact>
+    Public Sub SoilTypedAsTextIsReadByTheVoiceCommandTableIntoANewSoil()
+        ' FRM_Wizard: New FRM_SoilsFromTextDescribe(True); Generate hands each line to DeepSpeech's
+        ' word table and the command centre ("create soil ..." with a soil type, from/until elevations)
+        Dim P3 As New MOD_3D_Project.Project3D_Deep
+        MOD_3D_Project.Project3D = P3
+        P3.GeneralInfo.UnitSystem = 1
+        P3.Soils.Add(New MODsoils.Soil(False) With {.Name = "s0"})
+        P3.Soils.Add(New MODsoils.Soil(False) With {.Name = "s1"})
+        P3.Borings.Add(New MOD_BoringClass.Boring)
+        Dim DS As New MOD_DesignSectionClass.DesignSection
+        DS.ProjectInfo.UnitSystem = 1
+        DS.Staging.Add(New MOD_StageHolders.StageHolder)
+        DS.Staging(0).S.Add(New MOD_StageClass.Stage)
+        P3.DesignSections = {DS}
+        nDesignSection = 0
+        MOD_DeepSpeech.DeepSpeech = New MOD_DeepSpeech.DeepSpeechClass
+        ' the unit conversions, as the program's start sets them (SetNewUnitConversions(UnitConvert))
+        Dim UC = GetType(DLG_ColorSelector).Assembly.GetType("DEEPEX2014.MOD_UnitConversions")
+        Dim args = {UC.GetField("UnitConvert").GetValue(Nothing)}
+        UC.GetMethod("SetNewUnitConversions").Invoke(Nothing, args)
+        UC.GetField("UnitConvert").SetValue(Nothing, args(0))
+        Dim tm = OnDialog(Of FRM_SoilsFromTextDescribe)(
+            Sub(d)
+                Ctl(Of TextBox)(d, "TXT").Text = "medium dense sand from 10 until 4"
+                Ctl(Of Button)(d, "BTN_Generate").PerformClick()
+            End Sub)
+        Dim F As New FRM_SoilsFromTextDescribe(True)
+        tm.Dispose()
+        Assert.Equal(3, P3.Soils.Count)
+        Assert.Equal(0, P3.Soils(2).SoilType)   ' sand
+        Assert.True(P3.Soils(2).nSPT > 4)
+        F.Dispose()
+    End Sub
+
     ''' <summary>
     ''' Every form and user control of the program with a parameterless constructor is built;
     ''' only a missing resource counts (no .resx embedded under the name the form asks for, or a
