@@ -348,7 +348,7 @@ Public Class FormsTests
         UC.GetField("UnitConvert").SetValue(Nothing, args(0))
         Dim tm = OnDialog(Of FRM_SoilsFromTextDescribe)(
             Sub(d)
-                Ctl(Of TextBox)(d, "TXT").Text = "medium dense sand from 10 until 4"
+                Ctl(Of TextBox)(d, "TXT").Text = "medium dense sand from 10 to 4"
                 Ctl(Of Button)(d, "BTN_Generate").PerformClick()
             End Sub)
         Dim F As New FRM_SoilsFromTextDescribe(True)

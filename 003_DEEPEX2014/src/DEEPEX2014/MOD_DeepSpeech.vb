@@ -288,6 +288,8 @@ Public Module MOD_DeepSpeech
             R("embedment", ReasonChoices.Item_WallEmbedment)
             R("from", ReasonChoices.Item_From)
             R("until", ReasonChoices.Item_To)
+            ' "from 10 to 4": the command centre reads a layer between two elevations this way
+            R("to", ReasonChoices.Item_To)
             R("left wall", ReasonChoices.Item_Left, ReasonChoices.Item_LeftWall)
             R("right wall", ReasonChoices.Item_Right, ReasonChoices.Item_2ndWall)
             R("first wall", ReasonChoices.Item_LeftWall)
