@@ -73,9 +73,10 @@ Public Module MOD_FootingCalculator
 
         ''' <summary>
         ''' Lateral p-multiplier of pile iPile from the other piles for a load at angle BETAq (rad, plan):
-        ''' a pile within RATIO_D diameters ahead in the load direction takes RED_FRONT off, one behind
-        ''' RED_BACK, one beside RED_SIDE; the reduction falls linearly from a spacing of one diameter
-        ''' to none at RATIO_D diameters, and the reductions multiply.
+        ''' a pile with a neighbour within RATIO_D diameters behind it in the load direction (iPile
+        ''' leads) takes RED_FRONT off, one with a neighbour ahead of it (iPile trails in its shadow)
+        ''' RED_BACK, one with a neighbour beside it RED_SIDE; the reduction falls linearly from a
+        ''' spacing of one diameter to none at RATIO_D diameters, and the reductions multiply.
         ''' </summary>
         Public Function CalculateInteractionEffectBetweenPileAndPileList(ByRef P As Helical_Pile, ByRef L As List(Of FootingPile), ByVal iPile As Integer, ByVal BETAq As Double, ByVal RATIO_D As Double, ByVal RED_SIDE As Double, ByVal RED_FRONT As Double, ByVal RED_BACK As Double, ByRef MyI As ProjectInformation, ByRef HelicalAnchors() As Helical_Anchor, ByRef NonHelicalSections As List(Of Object)) As Double
             Dim D As Double = 0
@@ -95,9 +96,9 @@ Public Module MOD_FootingCalculator
                 If s > 0 Then c = (dx * Math.Cos(BETAq) + dy * Math.Sin(BETAq)) / s
                 Dim red As Double = RED_SIDE
                 If c >= 0.7071 Then
-                    red = RED_FRONT
-                ElseIf c <= -0.7071 Then
                     red = RED_BACK
+                ElseIf c <= -0.7071 Then
+                    red = RED_FRONT
                 End If
                 red *= Math.Min(1, (RATIO_D * D - s) / ((RATIO_D - 1) * D))
                 m *= Math.Max(0, 1 - red)

@@ -1,0 +1,85 @@
+Imports DEEPEX2014
+
+''' <summary>
+''' Footing piles and pile caps: the lateral group reduction of each pile and its share of the
+''' footing's lateral load, the cap's shell grid through the pile heads; the axial responses of a
+''' helical pile's plate and shaft.
+''' </summary>
+Public Class FootingAndSlopeTests
+
+    <Fact>
+    Public Sub TrailingPilesOfAFootingTakeTheLargerReduction()
+        ' Three piles D 0.5 in a row at 1.5 m (3 D), load toward +X; ratios as the footing analysis
+        ' (side 0.1, front 0.25, back 0.67, none beyond 6 D). At 3 D the reduction is scaled by
+        ' (6 D - 3 D) / (5 D) = 0.6: leading pile 1 - 0.25 x 0.6 = 0.85, trailing pile
+        ' 1 - 0.67 x 0.6 = 0.598, middle pile 0.85 x 0.598 = 0.5083 (the piles 6 D apart don't count).
+        Dim MyI As New MODprojectInfo.ProjectInformation
+        MyI.ConvDX = 1
+        ' a new anchor sets up its concrete section from the rebar table the program loads at start
+        If MOD_Concrete.Rebars Is Nothing Then ReDim MOD_Concrete.Rebars(0)
+        Dim HA() As Helical_Anchor = {New Helical_Anchor}
+        HA(0).Dp = 0.5
+        Dim L As New List(Of FootingPile)
+        For Each x In {0.0, 1.5, 3.0}
+            Dim p As New FootingPile
+            p.MyPile.MyPile.isHelical = True : p.MyPile.MyPile.Index = 0 : p.MyPile.MyPile.X = x
+            L.Add(p)
+        Next
+        Dim FC As New MOD_FootingCalculator.FootingCalculator
+        Dim PRED(2) As MOD_FootingCalculator.PYred
+        For i = 0 To 2
+            PRED(i) = New MOD_FootingCalculator.PYred
+            PRED(i).Pred.Add(FC.CalculateInteractionEffectBetweenPileAndPileList(L(i).MyPile.MyPile, L, i, 0.0, 6.0, 0.1, 0.25, 0.67, MyI, HA, Nothing))
+        Next
+        Assert.InRange(PRED(0).GetFactor(0), 0.598 - 0.000001, 0.598 + 0.000001)
+        Assert.InRange(PRED(1).GetFactor(0), 0.5083 - 0.000001, 0.5083 + 0.000001)
+        Assert.InRange(PRED(2).GetFactor(0), 0.85 - 0.000001, 0.85 + 0.000001)
+        ' the leading pile's share of the lateral load: 0.85 / (0.598 + 0.5083 + 0.85) = 0.434494
+        Assert.InRange(MOD_FootingCalculator.PYred.GetShareOfLoad(PRED, 0, 2), 0.434494 - 0.000001, 0.434494 + 0.000001)
+    End Sub
+
+    <Fact>
+    Public Sub PileCapGridRunsThroughEveryPileHead()
+        ' Cap 6 x 4 with piles at (+-1.5, +-1): x lines -3, -1.5, 1.5, 3, no gap over 6/4 = 1.5
+        ' -> -3, -1.5, 0, 1.5, 3; y lines -2, -1, 1, 2, no gap over 1 -> -2, -1, 0, 1, 2.
+        ' The head at (1.5, 1) is node 1000001 + 3 x 5 + 3 = 1000019.
+        Dim G As New MOD_PyPile.Pilegroup
+        Dim xc As New List(Of Single) From {-1.5F, 1.5F, -1.5F, 1.5F}
+        Dim yc As New List(Of Single) From {-1.0F, -1.0F, 1.0F, 1.0F}
+        G.DefineSlabandPiles(6.0, 4.0, 1.0, 30000000.0, 0.2, New List(Of MOD_PyPile.PyPile), xc, yc)
+        Assert.Equal(New Double() {-3, -1.5, 0, 1.5, 3}, G.slab.gx.ToArray)
+        Assert.Equal(New Double() {-2, -1, 0, 1, 2}, G.slab.gy.ToArray)
+        Assert.Equal(1000019, G.slab.getNode(xc(3), yc(3)))
+    End Sub
+
+    <Fact>
+    Public Sub HelicalPlateAndShaftAxialResponses()
+        ' Plate D 1 (A = pi/4), E 10000, v 0.3, Pult 110, Rf 0.9: at P = 110/11 = 10,
+        ' q = 12.7324, y = pi/4 q/E D (1 - v^2) 0.85 / (1 - 0.9 x 10/110) = 0.00084243;
+        ' the last point is Pult at no less than D/4 = 0.25.
+        Dim PR As New HelicPlateResults
+        PR.D = 1 : PR.Ah = Math.PI / 4
+        PR.MySL = {New MODsoils.Soil With {.v = 0.3}}
+        PR.Esoil = {10000.0} : PR.V_SVE = {0.0} : PR.CAPGEOULT = {110.0} : PR.CAPGEOULT_TENS = {0.0}
+        Dim HS As New Helical_Analysis_Settings With {.Settlement_EXP_Rf = 0.9}
+        Dim PY As New PYresponse
+        Dim PAC As New MOD_PileSettlementAnalysis.PileAnalysisCalculator
+        PAC.SetPlatePYresponse(0, PY, PR, HS, 1.0, 1.0, 1.0, 1.0, 2.0, True, 1, False)
+        Assert.Equal(10.0, PY.P(10), 9)
+        Assert.InRange(PY.y(10), 0.00084243 - 0.00000001, 0.00084243 + 0.00000001)
+        Assert.Equal(110.0, PY.P(PY.P.GetUpperBound(0)), 9)
+        Assert.Equal(0.25, PY.y(PY.y.GetUpperBound(0)), 9)
+
+        ' Shaft A 2 in2 over 10 ft with a welded pipe (A 3, Dp 5, Tp 0.25) and its infill (Ec 4000)
+        ' near the head: EA = 29000 (2 + 3) + 4000 (pi/4 4.5^2 - 2) = 200617.3 kips; k = EA / 120 in
+        Dim MyI As New MODprojectInfo.ProjectInformation
+        MODprojectInfo.ResetProjectInfo(MyI, 1)
+        If MOD_Concrete.Rebars Is Nothing Then ReDim MOD_Concrete.Rebars(0)
+        Dim H As New Helical_Anchor
+        H.A = 2 : H.Dp = 2 : H.Ec = 4000 : H.HasExternalPipe = True
+        H.ExternalPipe.A = 3 : H.ExternalPipe.Dp = 5 : H.ExternalPipe.Tp = 0.25
+        Dim HP As New Helical_Pile With {.Lexternal = 5}
+        Dim k As Double = MOD_PileSettlementAnalysis.PileAnalysisCalculator.Kaxial_Shaft(0, H, 10.0, HS, MyI, False, False, 2.0, HP, Nothing)
+        Assert.InRange(k, 1671.81 - 0.01, 1671.81 + 0.01)
+    End Sub
+End Class
