@@ -1,9 +1,11 @@
 Imports DEEPEX2014
+Imports DEEPEX2014.MOD_SlopeStabl
 
 ''' <summary>
 ''' Footing piles and pile caps: the lateral group reduction of each pile and its share of the
 ''' footing's lateral load, the cap's shell grid through the pile heads; the axial responses of a
-''' helical pile's plate and shaft.
+''' helical pile's plate and shaft; a slope's factor of safety and the thrust a wall must give
+''' to hold a sliding wedge.
 ''' </summary>
 Public Class FootingAndSlopeTests
 
@@ -81,5 +83,80 @@ Public Class FootingAndSlopeTests
         Dim HP As New Helical_Pile With {.Lexternal = 5}
         Dim k As Double = MOD_PileSettlementAnalysis.PileAnalysisCalculator.Kaxial_Shaft(0, H, 10.0, HS, MyI, False, False, 2.0, HP, Nothing)
         Assert.InRange(k, 1671.81 - 0.01, 1671.81 + 0.01)
+    End Sub
+
+    ''' <summary>
+    ''' A vertical cut 10 high in one soil (left ground at 0 for x &lt; 0, right ground at 10),
+    ''' dry, no wall at this stage, with the search settings a new section gets.
+    ''' </summary>
+    Private Shared Function Cut(ByVal c As Double, ByVal phi As Double, ByRef P3 As MOD_3D_Project.Project3D_Deep, ByRef SS As SlopeSearch, ByRef Bor As MOD_BoringClass.Boring, ByRef SL As List(Of MODsoils.Soil)) As MOD_DesignSectionClass.DesignSection
+        P3 = New MOD_3D_Project.Project3D_Deep
+        ReDim P3.WallSections(0) : P3.WallSections(0) = New MOD_Walls.Wall
+        MOD_3D_Project.Project3D = P3
+        SL = New List(Of MODsoils.Soil) From {New MODsoils.Soil, New MODsoils.Soil}
+        SL(1).FR = phi : SL(1).gt = 20 : SL(1).gd = 20 : SL(1).c = c
+        Bor = New MOD_BoringClass.Boring
+        Bor.MyLayers(1).EL = 10 : Bor.MyLayers(1).LayerIndx = 1
+        P3.Borings.Add(Bor)
+        Dim DS As New MOD_DesignSectionClass.DesignSection
+        DS.ProjectInfo = New MODprojectInfo.ProjectInformation
+        MODprojectInfo.ResetProjectInfo(DS.ProjectInfo, 2)
+        DS.Staging.Add(New MOD_StageHolders.StageHolder)
+        Dim ST As New MOD_StageClass.Stage
+        ST.SurfaceL = {New Dpoint With {.X = -50, .Y = 0}, New Dpoint With {.X = 0, .Y = 0}}
+        ST.SurfaceR = {New Dpoint With {.X = 0, .Y = 10}, New Dpoint With {.X = 50, .Y = 10}}
+        ST.Water.Z = -100
+        ST.BaseWallIsActive = False
+        DS.Staging(0).S.Add(ST)
+        SS = New SlopeSearch
+        DefaultSlopeSearch(SS, DS)
+        ' the Morgenstern-Price settings that the project reader gives a section without them
+        SS.MP_FSinitial = 1 : SS.MP_mEXP = 1 : SS.MP_vEXP = 1 : SS.MP_LamdaZero = 0
+        DS.SlopeSR = {SS}
+        Return DS
+    End Function
+
+    <Fact>
+    Public Sub SlopeCaseGivesTheBishopFactorOfACut()
+        ' Clay c 100, phi 0, g 20; circle centred on the top edge (0, 10), R 10, from the toe to
+        ' (10, 10), sliding toward -X: 10 slices 1 wide on the chords of the arc. With phi 0
+        ' Bishop's factor is c Sum(L) / Sum(W sin a) = 100 x 15.661323 / 654.175908 = 2.394054
+        ' (the exact arc would give 0.4712 c / g = 2.356).
+        Dim keep As MOD_3D_Project.Project3D_Deep = MOD_3D_Project.Project3D
+        Try
+            Dim P3 As MOD_3D_Project.Project3D_Deep = Nothing, SS As SlopeSearch, Bor As MOD_BoringClass.Boring = Nothing, SL As List(Of MODsoils.Soil) = Nothing
+            Dim DS = Cut(100, 0, P3, SS, Bor, SL)
+            Dim S As New SlidingSurface
+            Dim Xg() As Double = {-50, 0, 0, 50}, Zg() As Double = {0, 0, 10, 10}
+            Dim r As Integer = S.AnalyzeSlopeStabilityCase(0, DS, New General_SoilCode(0), 1, Bor, SL, SS, New SlopePoint With {.X = 0, .Y = 10}, 10.0, 0, 0, Xg, Zg, False,
+                New Dpoint, New Dpoint, 0.0, 0.0, Nothing, False, 0.0, 0.0, 1.0, False, New Dpoint, False, False, Nothing, False, P3.WallSections, P3)
+            Assert.Equal(1, r)
+            Assert.InRange(S.FSrot, 2.394054 - 0.000001, 2.394054 + 0.000001)
+        Finally
+            MOD_3D_Project.Project3D = keep
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub WallThrustHoldsTheCoulombWedge()
+        ' Sand phi 30, c 0, g 20, behind a smooth wall at x = 0 (the cut's face), plane from the toe
+        ' at 45 + phi/2 = 60 deg: W = 20 x 10^2 / (2 tan 60) = 577.35, F = W tan(60 - 30) = 333.33
+        ' (Rankine 0.5 x 20 x 10^2 / 3). With no wall force the wedge is far below FS 1.
+        Dim keep As MOD_3D_Project.Project3D_Deep = MOD_3D_Project.Project3D
+        Try
+            Dim P3 As MOD_3D_Project.Project3D_Deep = Nothing, SS As SlopeSearch, Bor As MOD_BoringClass.Boring = Nothing, SL As List(Of MODsoils.Soil) = Nothing
+            Dim DS = Cut(0, 30, P3, SS, Bor, SL)
+            Dim Plane As New SurfaceLine
+            Plane.GenerateFromDpoints({New Dpoint With {.X = 0, .Y = 0}, New Dpoint With {.X = 10 / Math.Sqrt(3), .Y = 10}})
+            Dim Xg() As Double = {-50, 0, 0, 50}, Zg() As Double = {0, 0, 10, 10}
+            Dim FZ, FW, ZW As Double
+            Dim S As New SlidingSurface
+            Dim F As Double = S.CustomSurface_HorizontalForce(True, True, 0.0, 0, DS, New General_SoilCode(0), Bor, SL, SS, New SlopePoint, 10.0, 0, 0, Xg, Zg, False, Plane, False, 0.0, 0.0,
+                False, False, False, FZ, FW, ZW, False, False, False, 0.0, False, 0.0, 1.0, False, P3)
+            Assert.InRange(F, 333.333 - 0.05, 333.333 + 0.05)
+            Assert.Equal(0.0, FW)
+        Finally
+            MOD_3D_Project.Project3D = keep
+        End Try
     End Sub
 End Class

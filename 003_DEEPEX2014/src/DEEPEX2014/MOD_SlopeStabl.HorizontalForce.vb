@@ -57,14 +57,22 @@ Partial Module MOD_SlopeStabl
             ' grows; the root is bracketed from F = 0 and closed by regula falsi (Illinois).
             Dim F0 As Double = 0.0#
             Dim h0 As Double = HF_Evaluate(Args, F0)
-            If Double.IsNaN(h0) Then Return Double.NaN
-            If h0 = 0.0# Then Return HF_Finish(Args, F0, FZfriction, FwaterX, ZwaterX)
+            If Slices Is Nothing OrElse Slices.GetUpperBound(0) < 0 Then Return Double.NaN
 
             Dim Wtotal As Double = 0.0#
             For i As Integer = 0 To Slices.GetUpperBound(0)
                 Wtotal += Math.Abs(Slices(i).Wn)
             Next
             Dim Stp As Double = Math.Max(0.25 * Wtotal, 1.0#)
+            ' The solver finds no factor for a mass far from equilibrium (a steep active wedge with
+            ' no wall force): start from the first force, in steps of Stp, at which it finds one.
+            For k As Integer = 1 To 8
+                If Not Double.IsNaN(h0) Then Exit For
+                F0 = k * Stp
+                h0 = HF_Evaluate(Args, F0)
+            Next
+            If Double.IsNaN(h0) Then Return Double.NaN
+            If h0 = 0.0# Then Return HF_Finish(Args, F0, FZfriction, FwaterX, ZwaterX)
             ' Direction that brings h toward zero.
             Dim Sgn As Double = If((h0 > 0) = ActiveB, 1.0#, -1.0#)
 
