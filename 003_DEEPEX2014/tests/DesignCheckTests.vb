@@ -3,7 +3,8 @@ Imports DEEPEX2014
 
 ''' <summary>
 ''' Design checks: the tieback factor a steel code's tension profile gives, the confinement of
-''' concrete-filled tubes in the nonlinear pile model, the sliding check of a heel block under a
+''' concrete-filled tubes and the torsion of reinforced sections in the nonlinear pile model, the
+''' sliding check of a heel block under a
 ''' raker, and the EC8 behaviour factor from an allowable wall displacement.
 ''' </summary>
 Public Class DesignCheckTests
@@ -24,7 +25,7 @@ Public Class DesignCheckTests
     End Sub
 
     <Fact>
-    Public Sub FilledTubesConfineTheirConcrete()
+    Public Sub PileSectionsConfineTheirConcreteAndTakeTorsion()
         ' Circular tube D 400, t 10 (D/t 40), fc 40, fy 350 (Liang and Fragomeni):
         ' v'e = 0.881e-6 x 40^3 - 2.58e-4 x 40^2 + 0.01953 x 40 + 0.4011 = 0.825884
         ' ve = 0.2312 + 0.3582 v'e - 0.1524 r + 4.843 v'e r - 9.169 r^2 (r = 40/350) = 0.846971
@@ -39,6 +40,12 @@ Public Class DesignCheckTests
         Dim Sq As New ConcLiangRec
         Sq.inputconfinedConcrete(40, 0.002, 30000, 350, 2, 360, 10)
         Assert.Equal(0.75, Sq.DuctilityFactor(), 9)
+        ' Reinforced rectangle 0.6 x 0.4, Ec 30e6: torsion constant a c^3 (1/3 - 0.21 c/a (1 - c^4 / (12 a^4)))
+        ' = 0.6 x 0.4^3 x 0.195638 = 0.0075125, GJ = Ec / 1.4 x J = 160982
+        Dim R As New ConcreteRec
+        R.inputConcreteRectangular(1, 2, 3, 0.6, 0.4, 0.05, 3, 2, 0.0003, 30000000.0)
+        Dim GJ As Single = CSng(GetType(InelasticSection).GetField("GJ", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(R))
+        Assert.InRange(GJ, 160982 - 1, 160982 + 1)
     End Sub
 
     <Fact>
