@@ -4,8 +4,8 @@ Imports DEEPEX2014
 ''' <summary>
 ''' Design checks: the tieback factor a steel code's tension profile gives, the confinement of
 ''' concrete-filled tubes and the torsion of reinforced sections in the nonlinear pile model, the
-''' sliding check of a heel block under a
-''' raker, and the EC8 behaviour factor from an allowable wall displacement.
+''' sliding check of a heel block under a raker, and the EC8 behaviour factor from an allowable
+''' wall displacement.
 ''' </summary>
 Public Class DesignCheckTests
 
