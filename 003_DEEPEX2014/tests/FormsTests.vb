@@ -110,6 +110,16 @@ Public Class FormsTests
     End Sub
 
     <Fact>
+    Public Sub AddedSurchargeGridSpansItsSpacing()
+        ' the ribbon's "add grid": SurchargeGrid_Add(U, stage, stages, Z, X1 = 2, Y1 = 3, DX = 5, DY = 5, nX = 1, nY = 1)
+        ' -> the far corner (1, 1) at (2 + 5, 3 + 5) = (7, 8)
+        Dim U() As MOD_Surcharges.SurchargeGrid = Nothing
+        MOD_Surcharges.SurchargeGrid_Add(U, 0, 2, 0.0, 2.0, 3.0, 5.0, 5.0, 1.0, 1.0)
+        Assert.Equal(7.0, U(0).x(1, 1))
+        Assert.Equal(8.0, U(0).y(1, 1))
+    End Sub
+
+    <Fact>
     Public Sub ChangeCommandAddsTheSoilChangeChosenFromTheMenu()
         ' FormMainNew: MNU_Change_FR opens New FRM_ChangeCommand(4, DS, StageCur, -2) for a friction change
         Dim P3 As New MOD_3D_Project.Project3D_Deep

@@ -533,8 +533,10 @@ Partial Module MOD_Surcharges
         Public Sub New(ByVal tempS As String, ByVal MyN As Integer, ByVal nST As Integer, ByVal nX As Integer, ByVal ny As Integer, ByVal X1 As Double, ByVal Y1 As Double, ByVal Z1 As Double, ByVal DX1 As Double, ByVal DY1 As Double, ByVal THETA1 As Double, GeneratePointsB As Boolean)
 
             Name = tempS
-            nX = nX
-            ny = ny
+            Me.nX = nX
+            Me.nY = ny
+            DX = DX1
+            DY = DY1
             Xo = X1
             Yo = Y1
             Zo = Z1
