@@ -144,14 +144,13 @@ Partial Module MOD_SlopeStabl
             Dim OptionIncludeWaterForce As Boolean
             Dim tempSoilCode As New General_SoilCode(0)
             tempSoilCode.S(0) = ReturnSlopeCodeCase(MyN, tempUserCode, UserSoilCase1, DS, SS, OptionIncludeWaterForce)
-            Dim ST As Stage = DS.Staging(Windex).S(MyN)
             Dim UseMobShear As Boolean = SS.UseAvailableNailShearMethod
 
-            ' Vertical loads on the slices, then the wall, support-element and end-face forces.
+            ' Vertical loads on the slices, then the wall and support-element forces (the end faces carry
+            ' none, as in AnalyzeSlopeStabilityCaseTipWedge).
             Qy_Slice(MyN, YlimMIN, YlimMax, Me, SS, DS, tempSoilCode, DR_Side, 0, False, 1.0R, OptionIncludeWaterForce, SLP, P3)
             PlaceWallFZcomponentsOnSlices(MyN, Me, DS, tempUserCode)
             SetSupportElementResistances(DS.SupportElements, MyN, DS, DR_Side, Me, SS, SLP, MySoils, MyB, tempUserCode, UseMobShear)
-            MomentForces_VerticalEndSoilForces(SS, ST, MyN, Me, ST.Water, MyB, DS.Staging(Windex).MyWall, MySoils, tempUserCode, DS, UseCustomLineMode, UseSlopeCodeB, SLP, DS.Staging(Windex).Wres, P3)
             NailsAreInteresectedB = False
 
             ' Bishop needs a circle: with wedges, blocks or a user surface the general method runs.
