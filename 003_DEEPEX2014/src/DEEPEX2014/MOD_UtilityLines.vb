@@ -1793,14 +1793,14 @@ Public Module MOD_UtilityLines
                     End If
                     Bx.X_END = Bx.GetEndNodeFromDirectionVector(-1)
                     ReDim Bx.DrawNodes(0 To 2)
-                    Bx.DrawNodes(0) = New Node3D(Bx.X_START.X, Bx.X_START.Y, Bx.X_START.Y)
+                    Bx.DrawNodes(0) = New Node3D(Bx.X_START.X, Bx.X_START.Y, Bx.X_START.Z)
                     Bx.AddStage(nST1)
                     ' The bolt is active from the activation stage of its section up to nST1.
                     Bx.SetActive(nST, nST1)
                     Bx.angleZ = angZdeg
                     Dim NN As MOD_NodeClass.NODE = Bx.GetEndNodeFromDirectionVector(Lfree)
-                    Bx.DrawNodes(1) = New Node3D(NN.X, NN.Y, NN.Y)
-                    Bx.DrawNodes(2) = New Node3D(Bx.X_END.X, Bx.X_END.Y, Bx.X_END.Y)
+                    Bx.DrawNodes(1) = New Node3D(NN.X, NN.Y, NN.Z)
+                    Bx.DrawNodes(2) = New Node3D(Bx.X_END.X, Bx.X_END.Y, Bx.X_END.Z)
                     BL.Add(Bx)
                 End If
             Next
