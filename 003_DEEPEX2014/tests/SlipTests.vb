@@ -21,4 +21,43 @@ Public Class SlipTests
         Assert.Equal(5.0, B.DrawNodes(2).Y, 6)
     End Sub
 
+    Private Shared Function LinePoint(x As Double, y As Double, z As Double) As ItemLinePoint
+        Dim p As New ItemLinePoint(False)
+        For Each f In {"x", "y", "z"}
+            GetType(sNodeCl).GetField(f, BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(p.N1, If(f = "x", x, If(f = "y", y, z)))
+        Next
+        Return p
+    End Function
+
+    <Fact>
+    Public Sub PlanMenuAddsTheTunnelSettlementOnce()
+        ' The plan's "Calc settlements" on a tunnel line (D = 6 at z = -10, VL 1 %): a surface
+        ' point at z = 10 over its middle settles Smax = 0.011280 (as TunnelSettlementTests).
+        Dim old3D = Project3D, oldGS = GlobalSettlements3D
+        Try
+            Project3D = New Project3D_Deep With {.StageNumber = 1}
+            Project3D.TunnelSections.Add(New TunnelSection(False) With {.Tag = "T1", .SHAPE_TYPE = 0, .r = 3})
+            Dim itm As New ItemLineSegment(False) With {.SECTION_TAG = "T1"}
+            itm.Items.Add(LinePoint(0, 0, -10))
+            itm.Items.Add(LinePoint(200, 0, -10))
+            itm.StageProperties.Add(New ItemStageProperties With {.MyN = 0, .UseVolumeLoss = True, .VolumeLossPercent = 1})
+            Dim un As New UtilityNetwork(False)
+            un.Items.Add(itm)
+            Project3D.UtilityNetworks.Add(un)
+            GlobalSettlements3D = New GlobalSettlements
+            For i = 0 To 1 : GlobalSettlements3D.StageSettl.Add(New StageGlobalSettlement) : Next
+            GlobalSettlements3D.StageSettl(1).pointList.Add(New SettlementPoint With {.x = 100, .y = 0, .z = 10})
+
+            Dim f = Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(FRM_DrawPlanNew))
+            Dim det As New DetectionCollection
+            det.valUtils.Add(0)
+            GetType(FRM_DrawPlanNew).GetField("objDetected", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, det)
+            GetType(FRM_DrawPlanNew).GetMethod("MNU_TUN_SETTL_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {Nothing, EventArgs.Empty})
+
+            Assert.InRange(GlobalSettlements3D.StageSettl(1).pointList(0).DV, 0.01127, 0.01129)
+        Finally
+            Project3D = old3D : GlobalSettlements3D = oldGS
+        End Try
+    End Sub
+
 End Class

@@ -476,8 +476,6 @@ Partial Public Class FRM_DrawPlanNew
 
             MOD_TunnelSettlementCalcs.TunnelSettlementCalculator.CalculateSettlementOnPointDueToItemLineSegment(UtlLn, Project3D, 5, 5, cStage, GlobalSettlements3D.StageSettl(cStage).pointList, False)
 
-            MOD_TunnelSettlementCalcs.TunnelSettlementCalculator.CalculateSettlementOnPointDueToItemLineSegment(UtlLn, Project3D, 5, 5, cStage, GlobalSettlements3D.StageSettl(cStage).pointList, False)
-
 
         End If
     End Sub
