@@ -60,4 +60,17 @@ Public Class SlipTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub SandSpringOfABatterPileIsTheSameOnEveryCall()
+        ' A pile battered 10 degrees in Reese sand: the 3D model records each node's spring with
+        ' one call; two nodes at the same depth get the same curve.
+        Dim s As New SandReese
+        s.inputSandReese(10, 0, -10, 30, 0, 18, False, 100000)
+        Dim P1(), U1(), P2(), U2() As Object
+        s.MaterialRecorderDeepFEM(P1, U1, 1, -5.0, 0.6, 1.0, 10.0)
+        s.MaterialRecorderDeepFEM(P2, U2, 2, -5.0, 0.6, 1.0, 10.0)
+        Assert.Equal(U1, U2)
+        Assert.Equal(P1, P2)
+    End Sub
+
 End Class

@@ -191,7 +191,7 @@ Public Class SandReese
             End If
         End If
 
-        Kpy = cr * Kpy
+        Dim Kpy As Single = cr * Me.Kpy
         ' Example for D = 0.8: y3 = 0.0133, Lu = 0.03 and Lum = 0.06. Lum is always twice Lu, and
         ' the curve is flat at the static value between them.
         Dim Lum As Double = 6 * D / 80
@@ -286,7 +286,7 @@ Public Class SandReese
             End If
         End If
 
-        Kpy = cr * Kpy
+        Dim Kpy As Single = cr * Me.Kpy
         Dim Lum As Double = 6 * D / 80
         Dim Lu As Double = 3 * D / 80
         Dim y3 As Double = D / 60
