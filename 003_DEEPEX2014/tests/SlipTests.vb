@@ -73,4 +73,16 @@ Public Class SlipTests
         Assert.Equal(P1, P2)
     End Sub
 
+    <Fact>
+    Public Sub SlopeCriterionMetOnTheFirstLoadStepGivesTheFirstPoint()
+        ' A pile response already steeper than the criterion's slope (0.025) on its first step:
+        ' 0.05 then 0.1 per unit load. The acceptance test reads the first point, load 0.
+        Dim PS As New PileSettlementAcceptance With {.IsUltimateCriterion = True, .DefineFromSlope = True, .mSlope = 0.025}
+        Dim PYr As New PYresponse With {.P = {0, 10, 20}, .y = {0, 0.5, 1.5}}
+        Dim yU, Pu As Double
+        Assert.True(PS.FindPYatSlope(PYr, PS.mSlope, yU, Pu))
+        Assert.Equal(0.0, Pu)
+        Assert.Equal(0.0, yU)
+    End Sub
+
 End Class

@@ -432,8 +432,8 @@ Public Module MOD_PileAcceptanceCriteria
                 If mCur >= m1 Then
                     ' On the first segment whose slope reaches m1, Y and P are taken from the
                     ' previous and current slopes, with slope as the lookup variable.
-                    Yval1 = Find_VALinBetweenX(m1, mPrev, PY1.Y(I - 2), mCur, PY1.Y(I - 1))
-                    Pval1 = Find_VALinBetweenX(m1, mPrev, PY1.P(I - 2), mCur, PY1.P(I - 1))
+                    Yval1 = Find_VALinBetweenX(m1, mPrev, PY1.Y(Math.Max(I - 2, 0)), mCur, PY1.Y(I - 1))
+                    Pval1 = Find_VALinBetweenX(m1, mPrev, PY1.P(Math.Max(I - 2, 0)), mCur, PY1.P(I - 1))
                     FindPYatSlope = True
                     Exit Function
                 End If
