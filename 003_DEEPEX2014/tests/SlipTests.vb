@@ -85,4 +85,30 @@ Public Class SlipTests
         Assert.Equal(0.0, yU)
     End Sub
 
+    <Fact>
+    Public Sub SlabStripAlongXTakesTheSlabMomentInX()
+        ' One 6-node triangle (0,0), (2,0), (0,2) as four shells with M11 = 10 and M22 = 0 at
+        ' stage 0. A strip along x takes M11 in full (as the pile cap mesh strip takes Mxx), not
+        ' the M22 that is zero.
+        Dim p As Double(,) = {{0, 0}, {2, 0}, {0, 2}, {1, 0}, {1, 1}, {0, 1}}
+        Dim mesh As New Gmsh3D
+        For i = 0 To 5 : mesh.nodes.Add(New FEnode3D(i + 1, p(i, 0), p(i, 1), 0, 3)) : Next
+        mesh.TriangleQuadElements.Add(New FEquadTriangle3D(mesh.nodes(0), mesh.nodes(1), mesh.nodes(2), mesh.nodes(3), mesh.nodes(4), mesh.nodes(5)))
+        Dim per = mesh.nodes.Take(3).Select(Function(n) New FEnode3D(0, n.x, n.y, 0, 6)).ToList
+        Dim S As New FEslab3D("S", per, 0.3, 30000000.0, 0.2, 0, 0, {True}, False, {1.0, 0, 0}, {0, 1.0, 0})
+        Dim nid As Integer = 0, eid As Integer = 0
+        S.ConstructModel(mesh, New List(Of FEnode3D), nid, eid, 0.001)
+        Dim stresses(4, 33) As Double
+        For e = 0 To 3
+            For g = 0 To 3 : stresses(e, 1 + 8 * g + 3) = 10 : Next
+        Next
+        S.Import(stresses, 0)
+        Dim R As New FEpilegroup3D(False) With {.slab = S}
+        Dim o As New MOD_SlabStrip.SlabStripResults
+        o.Reset(1)
+        o.x = {0.2, 1.0} : o.y = {0.3, 0.3}
+        GetType(FEpilegroup3D).Assembly.GetType("DEEPEX2014.MOD_SlabStripGenerator+SlabStripGenerator").GetMethod("GetSlabStripSegmentMomentFE").Invoke(Nothing, {o, R, 0})
+        Assert.Equal(10.0, Math.Abs(o.Mxx(0)), 6)
+        Assert.Equal(10.0, Math.Abs(o.Mxx(1)), 6)
+    End Sub
 End Class

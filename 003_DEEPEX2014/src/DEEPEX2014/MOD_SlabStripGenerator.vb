@@ -1043,7 +1043,7 @@ Module MOD_SlabStripGenerator
 
             For i = 0 To nn
                 Dim mx As Double, my As Double, qx As Double, qy As Double
-                mx = R.slab.getMyyslabValue(MyN, o.x(i), o.y(i))
+                mx = R.slab.getslabValue(3, o.x(i), o.y(i), 0, MyN, True)
                 my = R.slab.getMyyslabValue(MyN, o.x(i), o.y(i))
                 qx = R.slab.getqxslabValue(MyN, o.x(i), o.y(i))
                 qy = R.slab.getqyslabValue(MyN, o.x(i), o.y(i))
