@@ -400,6 +400,7 @@ Partial Public Class DeepMainElegant
             If VersionIsQuayWallOnly = False And VersionIsMSEWALLOnly = False Then
                 Dim mSplash As New SplashScreen2()
                 mSplash.Show()
+                Application.DoEvents() ' shows it now: the sleep below keeps the thread from handling its messages
                 ' Sleep blocks the start-up thread for 5 s while the splash screen is shown.
                 System.Threading.Thread.Sleep(5000)
                 mSplash.Close()
@@ -408,12 +409,14 @@ Partial Public Class DeepMainElegant
                 If VersionIsQuayWallOnly = True Then
                     Dim mSplash As New SplashScreenQuayWalls()
                     mSplash.Show()
+                    Application.DoEvents() ' shows it now: the sleep below keeps the thread from handling its messages
                     System.Threading.Thread.Sleep(5000)
                     mSplash.Close()
                 ElseIf VersionIsMSEWALLOnly = True Then
                     ' The MSE-wall-only build also shows the quay-wall splash screen.
                     Dim mSplash As New SplashScreenQuayWalls()
                     mSplash.Show()
+                    Application.DoEvents() ' shows it now: the sleep below keeps the thread from handling its messages
                     System.Threading.Thread.Sleep(5000)
                     mSplash.Close()
                 End If
