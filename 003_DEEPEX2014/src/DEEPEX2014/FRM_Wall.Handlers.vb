@@ -128,7 +128,12 @@ Partial Public Class FRM_Wall
         Me.Invalidate()
     End Sub
 
+    ''' <summary>
+    ''' Sets the project's bolts to the default ASTM list. SetDefaultAllAstmBolts appends, so the list is
+    ''' emptied first (a second press listed every bolt twice).
+    ''' </summary>
     Private Sub BTN_BoltDefault_Click(sender As Object, e As EventArgs) Handles BTN_BoltDefault.Click
+        P3.Bolts.Clear()
         MOD_Bolts.Bolt.SetDefaultAllAstmBolts(P3.Bolts, P3.GeneralInfo)
         CBX_Bolts.Items.Clear()
         If P3.Bolts Is Nothing Then Exit Sub

@@ -1,0 +1,266 @@
+Imports System.ComponentModel
+Imports System.Reflection
+Imports DEEPEX2014
+
+''' <summary>
+''' The handlers of issue 12 on the opened forms: each form is opened as its caller opens it, on a new
+''' project made by the program's own start; a value is typed and validated as WinForms does on a focus
+''' change, and read back from the object that the form edits.
+''' </summary>
+Public Class FormHandlersTests
+    Private Const BF As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.Static
+    Private Shared ReadOnly App As Assembly = GetType(DeepMainElegant).Assembly
+    Private Shared ProjectMade As Boolean
+
+    ''' <summary>What the program's start does before a form opens: folders, units, codes, a new project.</summary>
+    Public Sub New()
+        If ProjectMade Then Return
+        ModMain.VersionRelease = False
+        Dim main = Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(DeepMainElegant))
+        Dim Call1 = Sub(n As String, args0 As Object()) GetType(DeepMainElegant).GetMethod(n, BF).Invoke(main, args0)
+        Call1("SetParentAndOtherDirectories", {})
+        ' the folder above bin, as the start takes it (the runner shadow-copies the assembly)
+        Dim dir = IO.Path.GetDirectoryName(New Uri(GetType(FormHandlersTests).Assembly.CodeBase).LocalPath)
+        ModMain.ParentDirectory = dir.Substring(0, dir.Length - 3) & "\"
+        MOD_WallTypeClass.SetDefaultWallTypeClasses()
+        Dim UC = App.GetType("DEEPEX2014.MOD_UnitConversions"), U = UC.GetField("UnitConvert", BF)
+        Dim ua = New Object() {U.GetValue(Nothing)}
+        UC.GetMethod("SetNewUnitConversions", BF).Invoke(Nothing, ua)
+        U.SetValue(Nothing, ua(0))
+        MOD_ConcreteCode.SetDefaultConcreteCodes()
+        ' the start passes the field ByRef; through reflection the new array comes back at the end
+        Dim P = MOD_3D_Project.Project3D
+        P.DesignSections = {New MOD_DesignSectionClass.DesignSection}
+        Dim a As Object() = {P.DesignSections, True, False, P}
+        Dim closer = CloseMessageBoxes()
+        Call1("CreateNewProject", a)
+        closer.Dispose()
+        P.DesignSections = a(0)
+        ProjectMade = True
+    End Sub
+
+    ''' <summary>Message boxes about data files the test layout lacks (cost and section databases) are closed.</summary>
+    Private Shared Function CloseMessageBoxes() As Timer
+        Dim tm As New Timer With {.Interval = 200}
+        AddHandler tm.Tick, Sub()
+                                For Each f In Application.OpenForms.Cast(Of Form).ToList
+                                    If f.GetType.Assembly IsNot App AndAlso f.Visible Then f.Close()
+                                Next
+                            End Sub
+        tm.Start()
+        Return tm
+    End Function
+
+    ''' <summary>Builds a form as its caller does; act runs on it once its dialog shows, then it is cancelled.</summary>
+    Private Shared Sub OpenDialog(typeName As String, act As Action(Of Object), ParamArray args As Object())
+        Dim T = App.GetType("DEEPEX2014." & typeName)
+        Dim failure As Exception = Nothing
+        Dim tm As New Timer With {.Interval = 100}
+        AddHandler tm.Tick, Sub()
+                                Dim f = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.GetType Is T AndAlso x.Visible)
+                                If f Is Nothing Then Return
+                                tm.Stop()
+                                Try
+                                    act(f)
+                                Catch ex As Exception
+                                    failure = ex
+                                End Try
+                                f.DialogResult = DialogResult.Cancel
+                                f.Hide()
+                            End Sub
+        Dim closer = CloseMessageBoxes()
+        tm.Start()
+        Dim made = Activator.CreateInstance(T, BF, Nothing, args, Nothing)
+        tm.Dispose()
+        closer.Dispose()
+        If TypeOf made Is Form AndAlso failure Is Nothing AndAlso tm.Enabled Then
+            ' a form whose caller shows it
+            tm.Dispose()
+        End If
+        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
+    End Sub
+
+    ''' <summary>A member of a form: a control, a menu item or the data it edits.</summary>
+    Private Shared Function M(o As Object, name As String) As Object
+        Dim t As Type = o.GetType
+        While t IsNot Nothing
+            Dim p = t.GetProperty(name, BF Or BindingFlags.DeclaredOnly)
+            If p IsNot Nothing Then Return p.GetValue(o)
+            Dim fi = t.GetField(name, BF Or BindingFlags.DeclaredOnly)
+            If fi IsNot Nothing Then Return fi.GetValue(o)
+            t = t.BaseType
+        End While
+        Throw New MissingMemberException(o.GetType.Name, name)
+    End Function
+
+    ''' <summary>Types the text and leaves the box as WinForms does: Validating, then Validated unless cancelled.</summary>
+    Private Shared Function Enter(c As Control, text As String) As Boolean
+        c.Text = text
+        Dim e As New CancelEventArgs
+        GetType(Control).GetMethod("OnValidating", BF).Invoke(c, {e})
+        If Not e.Cancel Then GetType(Control).GetMethod("OnValidated", BF).Invoke(c, {EventArgs.Empty})
+        Return Not e.Cancel
+    End Function
+
+    ''' <summary>A click as the user's: the button may sit on a tab page that is not shown.</summary>
+    Private Shared Sub Click(c As Control)
+        GetType(Control).GetMethod("OnClick", BF).Invoke(c, {EventArgs.Empty})
+    End Sub
+
+    Private Shared Function ErrorText(f As Object, c As Object) As String
+        Return CType(M(f, "ErrorProvider1"), ErrorProvider).GetError(CType(c, Control))
+    End Function
+
+    <Fact>
+    Public Sub WallSectionValuesLandInTheEditedWall()
+        OpenDialog("FRM_Wall",
+            Sub(f)
+                Dim W = Function() M(f, "MyW1")(CInt(M(f, "nLST")))
+                Assert.True(Enter(M(f, "TXT_Asheet"), "12.5"), "TXT_Asheet")
+                Assert.Equal(12.5, CDbl(W().Sheet.A))
+                Assert.True(Enter(M(f, "TXT_IyySP"), "300"), "TXT_IyySP")
+                Assert.Equal(300.0, CDbl(W().Beam.Iyy))
+                Assert.True(Enter(M(f, "TXT_FEM3D_RATIOI2"), "7"), "TXT_FEM3D_RATIOI2")
+                Assert.Equal(7.0, CDbl(W().FEM3D_RATIOI2))
+                Assert.True(Enter(M(f, "TXT_COR_h"), "3.5"), "TXT_COR_h")
+                Assert.Equal(3.5, CDbl(W().CorrugatedSheet.h))
+                Assert.True(Enter(M(f, "TXT_LxUnbrace2"), "9"), "TXT_LxUnbrace2")
+                Assert.Equal(9.0, CDbl(W().LxUnbraced_Subgrade))
+                Assert.Equal("9", M(f, "TXT_LxUnbrace1").Text)
+                ' a bad value keeps the focus and shows the error, as the sibling boxes do
+                Dim bad = M(f, "TXT_IxxSP")
+                Assert.False(Enter(bad, "abc"))
+                Assert.NotEqual("", ErrorText(f, bad))
+                ' the default bolts, and the one picked goes into the corrugated sheet
+                Click(M(f, "BTN_BoltDefault"))
+                Dim cb = M(f, "CBX_Bolts")
+                Assert.True(cb.Items.Count > 1, "bolts")
+                cb.SelectedIndex = 1
+                Assert.Equal(CStr(cb.SelectedItem), CStr(W().CorrugatedSheet.MyBolt.Name))
+                Assert.Equal(CStr(W().CorrugatedSheet.MyBolt.Ast), M(f, "TXT_BoltArea").Text)
+            End Sub, False, 0, False, True)
+    End Sub
+
+    <Fact>
+    Public Sub SoilRockValuesAndEstimatesLandInTheSelectedSoil()
+        Dim f As New SoilData(0, 1, False)
+        f.Show()
+        Try
+            Dim S = M(f, "MySoils")(1)
+            Assert.True(Enter(M(f, "TXT_HB_GSI"), "55"), "TXT_HB_GSI")
+            Assert.Equal(55.0, CDbl(S.GSI))
+            Assert.True(Enter(M(f, "TXT_RockQu2"), "120"), "TXT_RockQu2")
+            Assert.Equal(120.0, CDbl(S.RockQu))
+            Assert.Equal("120", M(f, "TXT_RockQu").Text)
+            ' "Sand above water (dense) 225 pci", in a project in US units
+            Assert.Equal(1, MOD_3D_Project.Project3D.GeneralInfo.UnitSystem)
+            M(f, "SandAboveWaterdense225PciToolStripMenuItem").PerformClick()
+            Assert.Equal(225.0, CDbl(S.kReese))
+            Assert.Equal("225", M(f, "TXT_Kreese").Text)
+            M(f, "SoftClays002ToolStripMenuItem").PerformClick()
+            Assert.Equal(0.02, CDbl(S.e50))
+            M(f, "CBX_KnownSoil").SelectedIndex = 3
+            Assert.Equal(3, CInt(S.KnownSoilType))
+        Finally
+            f.Close()
+            f.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub MaterialListsShowTheSelectedMaterialAndStoreItsValues()
+        OpenDialog("FRM_StructuralMaterials",
+            Sub(f)
+                Dim lst = M(f, "LST_STL")
+                lst.SelectedIndex = lst.Items.Count - 1
+                Dim St = Function() M(f, "Msteel")(lst.SelectedIndex)
+                Assert.Equal(CStr(St().Name), M(f, "TXT_S_Name").Text)
+                Assert.Equal(CStr(St().E), M(f, "TXT_S_E").Text)
+                Assert.True(Enter(M(f, "TXT_S_g"), "0.5"), "TXT_S_g")
+                Assert.Equal(0.5, CDbl(St().g))
+                Dim reb = M(f, "LST_REB")
+                reb.SelectedIndex = 0
+                Assert.Equal(CStr(M(f, "Mrebar")(0).Name), M(f, "TXT_R_Name").Text)
+                Assert.True(Enter(M(f, "TXT_R_Fy"), "65"), "TXT_R_Fy")
+                ' a material is a structure: read it again from the form's list
+                Assert.Equal(65.0, CDbl(M(f, "Mrebar")(0).Fb))
+                Dim usr = M(f, "LST_User")
+                usr.SelectedIndex = 0
+                Assert.Equal(CStr(M(f, "Muser")(0).Name), M(f, "TXT_User_Name").Text)
+                Dim bad = M(f, "TXT_S_E")
+                Assert.False(Enter(bad, "abc"))
+                Assert.Equal("Enter a numeric value", ErrorText(f, bad))
+            End Sub, 0, 0, False, True)
+    End Sub
+
+    <Fact>
+    Public Sub LiningValuesLandInTheEditedWallAndCorrugatedSheet()
+        OpenDialog("FRM_linings",
+            Sub(f)
+                Dim W = Function() M(f, "MyW1")(CInt(M(f, "nLST")))
+                Assert.True(Enter(M(f, "TXT_Asheet"), "14"), "TXT_Asheet")
+                Assert.Equal(14.0, CDbl(W().Sheet.A))
+                Assert.True(Enter(M(f, "TXT_LxUnbrace3"), "6"), "TXT_LxUnbrace3")
+                Assert.Equal(6.0, CDbl(W().LxUnbraced_Subgrade))
+                Dim bad = M(f, "TXT_TwSheet")
+                Assert.False(Enter(bad, ""))
+                Assert.NotEqual("", ErrorText(f, bad))
+            End Sub, False, 0, False)
+
+        Dim T = App.GetType("DEEPEX2014.FRM_liningSections")
+        Dim F2 As Form = Activator.CreateInstance(T, BF, Nothing, {0}, Nothing)
+        F2.Show()
+        Try
+            ' the gallery's corrugated sheet item makes the selected lining a corrugated sheet lining
+            Dim G = M(F2, "GAL_Linings")
+            G.SelectedItem = G.Items(9)
+            Dim Lin = M(F2, "liningstemp")(CInt(M(F2, "LST").SelectedIndex))
+            Assert.Equal("corrugatedSheetLining", Lin.GetType.Name)
+            Assert.True(Enter(M(F2, "TXT_COR_h"), "4.5"))
+            Assert.Equal(4.5, CDbl(Lin.MySheet.h))
+            Assert.True(Enter(M(F2, "TXT_BoltFy"), "92"))
+            Assert.Equal(92.0, CDbl(Lin.MySheet.MyBolt.Fy))
+        Finally
+            F2.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ADeletedCostCategoryRowLeavesTheGridShowingTheProfile()
+        OpenDialog("FRM_BuildingDamageCostProfiles",
+            Sub(f)
+                M(f, "BTN_AddNew").PerformClick()
+                Dim P = M(f, "L")(CInt(M(f, "LST").SelectedIndex))
+                Dim D As DataGridView = M(f, "DGV")
+                Assert.True(P.Items.Count > 2)
+                Dim n As Integer = P.Items.Count
+                Dim third = P.Items(2).CAT_MIN
+                D.Item(0, 0).Value = "typed, not stored"
+                ' the user deletes the second row: UserDeletingRow, the row goes, UserDeletedRow
+                Dim row = D.Rows(1)
+                GetType(DataGridView).GetMethod("OnUserDeletingRow", BF).Invoke(D, {New DataGridViewRowCancelEventArgs(row)})
+                D.Rows.Remove(row)
+                GetType(DataGridView).GetMethod("OnUserDeletedRow", BF).Invoke(D, {New DataGridViewRowEventArgs(row)})
+                Assert.Equal(n - 1, CInt(P.Items.Count))
+                Assert.Equal(n - 1, D.Rows.Cast(Of DataGridViewRow).Count(Function(r) Not r.IsNewRow))
+                ' the grid is filled again from the profile
+                Assert.Equal(CStr(P.Items(0).CAT_MIN), CStr(D.Item(0, 0).Value))
+                Assert.Equal(CStr(third), CStr(D.Item(0, 1).Value))
+            End Sub, MOD_3D_Project.Project3D.BuildingDamageCostProfiles, MOD_3D_Project.Project3D.CounterNextBuildingDamageCostProfile)
+    End Sub
+
+    <Fact>
+    Public Sub MousePressOnTheDrawingStartsAClickOrAPan()
+        Dim f As New FormMainNew(0)
+        Dim press = Sub(b As MouseButtons) GetType(Control).GetMethod("OnMouseDown", BF).Invoke(f, {New MouseEventArgs(b, 1, 40, 30, 0)})
+        GetType(FormMainNew).GetField("Xcur", BF).SetValue(f, 12.0)
+        press(MouseButtons.Middle)
+        Assert.Equal(12.0, CDbl(M(f, "InitialX")))
+        GetType(FormMainNew).GetField("MouseCur", BF).SetValue(f, New Drawing.Point(40, 30))
+        press(MouseButtons.Left)
+        Assert.Equal(New Drawing.PointF(40, 30), f.PosInit)
+        Assert.Equal(12.0, CDbl(M(f, "Object_X")))
+        Assert.True(CType(M(f, "MyTimer"), Timer).Enabled)
+        f.Dispose()
+    End Sub
+End Class
