@@ -218,6 +218,12 @@ Public Class FormHandlersTests
             Assert.Equal("corrugatedSheetLining", Lin.GetType.Name)
             Assert.True(Enter(M(F2, "TXT_COR_h"), "4.5"))
             Assert.Equal(4.5, CDbl(Lin.MySheet.h))
+            ' a bolt picked from the default list goes into the sheet, a value typed after it too
+            Click(M(F2, "BTN_BoltDefault"))
+            Dim cb = M(F2, "CBX_Bolts")
+            cb.SelectedIndex = 2
+            Assert.Equal(CStr(cb.SelectedItem), CStr(Lin.MySheet.MyBolt.Name))
+            Assert.Equal(CStr(Lin.MySheet.MyBolt.Fu), M(F2, "TXT_BoltFu").Text)
             Assert.True(Enter(M(F2, "TXT_BoltFy"), "92"))
             Assert.Equal(92.0, CDbl(Lin.MySheet.MyBolt.Fy))
         Finally

@@ -91,14 +91,14 @@ Partial Friend Class FRM_liningSections
         Dim s As Object = liningstemp(LST.SelectedIndex)
 
 
-        ' Only works when the selected section's sheet has a Manufacturer of type
-        ' CorrugatedSheeting.
-        Dim cs As CorrugatedSheeting = s.MySheet.Manufacturer
+        ' Only works when the selected section is a corrugated sheet lining (it has a MySheet).
+        Dim cs As CorrugatedSheeting = s.MySheet
         ' Indexes Project3D.Bolts by the combo position. This relies on the combo having been
         ' filled from that list, in the same order, by UpdateBoltItemList.
         cs.MyBolt = Project3D.Bolts(CBX_Bolts.SelectedIndex).Clone
         TXT_BoltArea.Text = cs.MyBolt.Ast
-        TXT_BoltFu.Text = cs.MyBolt.Fy
+        TXT_BoltFy.Text = cs.MyBolt.Fy
+        TXT_BoltFu.Text = cs.MyBolt.Fu
         CBX_Bolts.Text = cs.MyBolt.Name
         TXT_BoltDiam.Text = cs.MyBolt.Diam
     End Sub
