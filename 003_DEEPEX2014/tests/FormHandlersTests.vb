@@ -131,6 +131,9 @@ Public Class FormHandlersTests
                 Dim bad = M(f, "TXT_IxxSP")
                 Assert.False(Enter(bad, "abc"))
                 Assert.NotEqual("", ErrorText(f, bad))
+                Dim sheet = M(f, "CBX_SheetPileA")
+                Assert.False(Enter(sheet, " "))
+                Assert.Equal("This is a required field", ErrorText(f, sheet))
                 ' the default bolts, and the one picked goes into the corrugated sheet
                 Click(M(f, "BTN_BoltDefault"))
                 Dim cb = M(f, "CBX_Bolts")
