@@ -346,12 +346,12 @@ Partial Public Class DeepMainElegant
 
     End Sub
 
-    Private Sub addEventsKeyUp(ByRef ctrl As Control)
+    Private Sub addEventsKeyUp(ByRef ctrl As System.Windows.Forms.Control)
 
         ' Handlers are attached to the whole control tree except MTXT_Command. A second call
         ' attaches them again, and each key-up event then runs twice.
         If ctrl.Name <> "MTXT_Command" Then AddHandler ctrl.KeyUp, AddressOf DeepMain_new_KeyUp
-        For Each CCTRL As Control In ctrl.Controls
+        For Each CCTRL As System.Windows.Forms.Control In ctrl.Controls
 
             addEventsKeyUp(CCTRL)
         Next
