@@ -1,5 +1,6 @@
 ' Generated from the declarations of the designer parts (Friend WithEvents X As T): each control is created,
 ' named, captioned from its name and placed in the container declared before it. Handles clauses wire the events.
+' A control whose code writes its caption as Tag & value carries the caption from its name in Tag.
 Namespace DEEPEX2014
 Partial Class DeepMainElegant
 
@@ -72,11 +73,11 @@ Partial Class DeepMainElegant
         Me.Label7 = New Elegant.Ui.Label() With {.Name = "Label7", .Text = "Label7"}
         Me.Label5 = New Elegant.Ui.Label() With {.Name = "Label5", .Text = "Label5"}
         Me.Label6 = New Elegant.Ui.Label() With {.Name = "Label6", .Text = "Label6"}
-        Me.RibbonDrop_EQ_Method = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_EQ_Method", .Text = "EQ Method"}
+        Me.RibbonDrop_EQ_Method = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_EQ_Method", .Text = "EQ Method", .Tag = "EQ Method: "}
         Me.RibbonButton6 = New Elegant.Ui.ToggleButton() With {.Name = "RibbonButton6", .Text = "RibbonButton6"}
         Me.CHK_EQ_FromHexc = New Elegant.Ui.CheckBox() With {.Name = "CHK_EQ_FromHexc", .Text = "EQ FromHexc"}
         Me.RTXT_EQ_B = New Elegant.Ui.TextBox() With {.Name = "RTXT_EQ_B"}
-        Me.RBTN_EQ_PAR_Water = New Elegant.Ui.DropDown() With {.Name = "RBTN_EQ_PAR_Water", .Text = "EQ PAR Water"}
+        Me.RBTN_EQ_PAR_Water = New Elegant.Ui.DropDown() With {.Name = "RBTN_EQ_PAR_Water", .Text = "EQ PAR Water", .Tag = "EQ PAR Water: "}
         Me.RBTN_EQ_EditParatie = New Elegant.Ui.Button() With {.Name = "RBTN_EQ_EditParatie", .Text = "EQ EditParatie"}
         Me.RibbonGroup28 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup28", .Text = "RibbonGroup28"}
         Me.RibbonGroup29 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup29", .Text = "RibbonGroup29"}
@@ -90,16 +91,16 @@ Partial Class DeepMainElegant
         Me.Label15 = New Elegant.Ui.Label() With {.Name = "Label15", .Text = "Label15"}
         Me.Separator5 = New Elegant.Ui.Separator() With {.Name = "Separator5"}
         Me.RibbonDrop_Wall1_D = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_Wall1_D", .Text = "Wall1 D"}
-        Me.RibbonDrop_Drive_FrictionMode = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_Drive_FrictionMode", .Text = "Drive FrictionMode"}
-        Me.RibbonDrop_RES_FrictionMode = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_RES_FrictionMode", .Text = "RES FrictionMode"}
+        Me.RibbonDrop_Drive_FrictionMode = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_Drive_FrictionMode", .Text = "Drive FrictionMode", .Tag = "Drive FrictionMode: "}
+        Me.RibbonDrop_RES_FrictionMode = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_RES_FrictionMode", .Text = "RES FrictionMode", .Tag = "RES FrictionMode: "}
         Me.RTXT_Wall1_D = New Elegant.Ui.TextBox() With {.Name = "RTXT_Wall1_D"}
         Me.Separator4 = New Elegant.Ui.Separator() With {.Name = "Separator4"}
         Me.RibbonDrop_Wall2_D = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_Wall2_D", .Text = "Wall2 D"}
-        Me.RibbonDrop_Drive_FrictionMode2 = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_Drive_FrictionMode2", .Text = "Drive FrictionMode2"}
-        Me.RibbonDrop_RES_FrictionMode2 = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_RES_FrictionMode2", .Text = "RES FrictionMode2"}
+        Me.RibbonDrop_Drive_FrictionMode2 = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_Drive_FrictionMode2", .Text = "Drive FrictionMode2", .Tag = "Drive FrictionMode2: "}
+        Me.RibbonDrop_RES_FrictionMode2 = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_RES_FrictionMode2", .Text = "RES FrictionMode2", .Tag = "RES FrictionMode2: "}
         Me.RTXT_Wall2_D = New Elegant.Ui.TextBox() With {.Name = "RTXT_Wall2_D"}
-        Me.RibbonDrop_SupportModel = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_SupportModel", .Text = "SupportModel"}
-        Me.RibbonDropDown_Cantilever = New Elegant.Ui.DropDown() With {.Name = "RibbonDropDown_Cantilever", .Text = "Down Cantilever"}
+        Me.RibbonDrop_SupportModel = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_SupportModel", .Text = "SupportModel", .Tag = "SupportModel: "}
+        Me.RibbonDropDown_Cantilever = New Elegant.Ui.DropDown() With {.Name = "RibbonDropDown_Cantilever", .Text = "Down Cantilever", .Tag = "Down Cantilever: "}
         Me.RBTN_StageMethods = New Elegant.Ui.Button() With {.Name = "RBTN_StageMethods", .Text = "StageMethods"}
         Me.RibbonGroup_Results_Stability = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_Results_Stability", .Text = "Results Stability"}
         Me.RBTN_Results_WallFS = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_WallFS", .Text = "Results WallFS"}
@@ -153,9 +154,9 @@ Partial Class DeepMainElegant
         Me.RibbonGroup58 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup58", .Text = "RibbonGroup58"}
         Me.RibbonGroup59 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup59", .Text = "RibbonGroup59"}
         Me.RibbonGroup60 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup60", .Text = "RibbonGroup60"}
-        Me.RibbonDrop_SteelCode_Allow = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_SteelCode_Allow", .Text = "SteelCode Allow"}
-        Me.RDROP_STR_Standard = New Elegant.Ui.DropDown() With {.Name = "RDROP_STR_Standard", .Text = "RDROP STR Standard"}
-        Me.RBTN_CONC_Code = New Elegant.Ui.DropDown() With {.Name = "RBTN_CONC_Code", .Text = "CONC Code"}
+        Me.RibbonDrop_SteelCode_Allow = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_SteelCode_Allow", .Text = "SteelCode Allow", .Tag = "SteelCode Allow: "}
+        Me.RDROP_STR_Standard = New Elegant.Ui.DropDown() With {.Name = "RDROP_STR_Standard", .Text = "RDROP STR Standard", .Tag = "RDROP STR Standard: "}
+        Me.RBTN_CONC_Code = New Elegant.Ui.DropDown() With {.Name = "RBTN_CONC_Code", .Text = "CONC Code", .Tag = "CONC Code: "}
         Me.CHK_Use_WallFS = New Elegant.Ui.CheckBox() With {.Name = "CHK_Use_WallFS", .Text = "Use WallFS"}
         Me.CHK_IncludeAxial = New Elegant.Ui.CheckBox() With {.Name = "CHK_IncludeAxial", .Text = "IncludeAxial"}
         Me.RTXT_Wall_STR_FS = New Elegant.Ui.TextBox() With {.Name = "RTXT_Wall_STR_FS"}
@@ -207,7 +208,7 @@ Partial Class DeepMainElegant
         Me.RTXT_Water_Right = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_Water_Right"}
         Me.BTN_Stage_Add = New Elegant.Ui.Button() With {.Name = "BTN_Stage_Add", .Text = "Stage Add"}
         Me.Label1 = New Elegant.Ui.Label() With {.Name = "Label1", .Text = "Label1"}
-        Me.RibbonDrop_DrainedMode = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_DrainedMode", .Text = "DrainedMode"}
+        Me.RibbonDrop_DrainedMode = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_DrainedMode", .Text = "DrainedMode", .Tag = "DrainedMode: "}
         Me._PanelMain = New System.Windows.Forms.Panel() With {.Name = "_PanelMain", .Dock = System.Windows.Forms.DockStyle.Fill}
         Me.SplitContainerMain = New System.Windows.Forms.SplitContainer() With {.Name = "SplitContainerMain", .Dock = System.Windows.Forms.DockStyle.Fill}
         Me.ToolStrip1 = New System.Windows.Forms.ToolStrip() With {.Name = "ToolStrip1"}
@@ -774,10 +775,10 @@ Partial Class DeepMainElegant
         Me.Separator1 = New Elegant.Ui.Separator() With {.Name = "Separator1"}
         Me.BTN_EditLoadCombs = New Elegant.Ui.Button() With {.Name = "BTN_EditLoadCombs", .Text = "EditLoadCombs"}
         Me.BTN_LoadCombAssign = New Elegant.Ui.Button() With {.Name = "BTN_LoadCombAssign", .Text = "LoadCombAssign"}
-        Me.RibbonDrop_WaterMode = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_WaterMode", .Text = "WaterMode"}
+        Me.RibbonDrop_WaterMode = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_WaterMode", .Text = "WaterMode", .Tag = "WaterMode: "}
         Me.Separator76 = New Elegant.Ui.Separator() With {.Name = "Separator76"}
         Me.Separator78 = New Elegant.Ui.Separator() With {.Name = "Separator78"}
-        Me.RDROP_AutoTB = New Elegant.Ui.DropDown() With {.Name = "RDROP_AutoTB", .Text = "RDROP AutoTB"}
+        Me.RDROP_AutoTB = New Elegant.Ui.DropDown() With {.Name = "RDROP_AutoTB", .Text = "RDROP AutoTB", .Tag = "RDROP AutoTB: "}
         Me.RibbonDrop_SCODE = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_SCODE", .Text = "SCODE"}
         Me.PopupMenu5 = New Elegant.Ui.PopupMenu()
         Me.RBTM_SCODE_None = New Elegant.Ui.Button() With {.Name = "RBTM_SCODE_None", .Text = "SCODE None"}
@@ -847,7 +848,7 @@ Partial Class DeepMainElegant
         Me.Separator50 = New Elegant.Ui.Separator() With {.Name = "Separator50"}
         Me.Separator84 = New Elegant.Ui.Separator() With {.Name = "Separator84"}
         Me.Separator38 = New Elegant.Ui.Separator() With {.Name = "Separator38"}
-        Me.RibbonDrop_DR_BelowSub = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_DR_BelowSub", .Text = "DR BelowSub"}
+        Me.RibbonDrop_DR_BelowSub = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_DR_BelowSub", .Text = "DR BelowSub", .Tag = "DR BelowSub: "}
         Me.DRP_BEAM_LEM = New Elegant.Ui.DropDown() With {.Name = "DRP_BEAM_LEM", .Text = "BEAM LEM"}
         Me.PopupMenu63 = New Elegant.Ui.PopupMenu()
         Me.Separator85 = New Elegant.Ui.Separator() With {.Name = "Separator85"}
@@ -888,7 +889,7 @@ Partial Class DeepMainElegant
         Me.TOG_Show_Ka_Kp_Searches = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Show_Ka_Kp_Searches", .Text = "Show Ka Kp Searches"}
         Me.MNU_AddNewLinkedSectionToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "MNU_AddNewLinkedSectionToolStripMenuItem", .Text = "AddNewLinkedSection"}
         Me.BTN_DXF = New Elegant.Ui.Button() With {.Name = "BTN_DXF", .Text = "DXF"}
-        Me.DRP_EQ_Mode_TwoWalls = New Elegant.Ui.DropDown() With {.Name = "DRP_EQ_Mode_TwoWalls", .Text = "EQ Mode TwoWalls"}
+        Me.DRP_EQ_Mode_TwoWalls = New Elegant.Ui.DropDown() With {.Name = "DRP_EQ_Mode_TwoWalls", .Text = "EQ Mode TwoWalls", .Tag = "EQ Mode TwoWalls: "}
         Me.PopupMenu65 = New Elegant.Ui.PopupMenu()
         Me.TOG_EQ_2_AUTO = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EQ_2_AUTO", .Text = "EQ 2 AUTO"}
         Me.TOG_EQ_2_LEFT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EQ_2_LEFT", .Text = "EQ 2 LEFT"}
@@ -2106,10 +2107,10 @@ Partial Class DeepMainElegant
         Me.RTXT_EQ_Ax = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_EQ_Ax"}
         Me.RTXT_EQ_Az = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_EQ_Az"}
         Me.TOG_Settle_Calc = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Settle_Calc", .Text = "Settle Calc"}
-        Me.RibbonDrop_Drive = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_Drive", .Text = "Drive"}
-        Me.RibbonDrop_Resist = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_Resist", .Text = "Resist"}
-        Me.RibbonDrop_AnalysisType = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_AnalysisType", .Text = "AnalysisType"}
-        Me.LABEL_SOILCODE = New Elegant.Ui.Label() With {.Name = "LABEL_SOILCODE", .Text = "EL SOILCODE"}
+        Me.RibbonDrop_Drive = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_Drive", .Text = "Drive", .Tag = "Drive: "}
+        Me.RibbonDrop_Resist = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_Resist", .Text = "Resist", .Tag = "Resist: "}
+        Me.RibbonDrop_AnalysisType = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_AnalysisType", .Text = "AnalysisType", .Tag = "AnalysisType: "}
+        Me.LABEL_SOILCODE = New Elegant.Ui.Label() With {.Name = "LABEL_SOILCODE", .Text = "EL SOILCODE", .Tag = "EL SOILCODE: "}
         Me.RBTN_DriveFluidPressures = New Elegant.Ui.Button() With {.Name = "RBTN_DriveFluidPressures", .Text = "DriveFluidPressures"}
         Me.TXT_Tieback_FS_STR = New Elegant.Ui.TextBox() With {.Name = "TXT_Tieback_FS_STR"}
         Me.btnDrawWalerBeam2 = New Elegant.Ui.ToggleButton() With {.Name = "btnDrawWalerBeam2", .Text = "DrawWalerBeam2"}
