@@ -1,0 +1,67 @@
+Imports DEEPEX2014
+
+''' <summary>
+''' The program's development start, run as its own process by MainWindowTests: behind the licence
+''' check (VersionRelease False, as the development build sets it), the program's Sub Main builds the
+''' main window, which shows itself modally. A timer answers the first start's dialogs as a user
+''' does (the country settings and the analysis method with their
+''' defaults, the getting-started choice closed), then reads what the
+''' main window shows, prints it and closes it. Any other window that comes up is printed and ends
+''' the run with exit code 2.
+''' </summary>
+Module MainWindowRun
+
+    Private WithEvents Probe As New Timer With {.Interval = 1000}
+
+    <STAThread()>
+    Sub Main()
+        ModMain.VersionRelease = False
+        Probe.Start()
+        DeepMainElegant.Main(New String() {})
+        Environment.Exit(0)
+    End Sub
+
+    Private Sub Probe_Tick(sender As Object, e As EventArgs) Handles Probe.Tick
+        Dim Shown = Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible).ToList()
+        For Each F In Shown
+            If TypeOf F Is FRM_StartSettings Then
+                CType(F.Controls.Find("BTNOk", True)(0), Button).PerformClick()
+                Return
+            ElseIf TypeOf F Is FRM_StartAnalysisMethod Then
+                CType(F.Controls.Find("BTN_OK", True)(0), Button).PerformClick()
+                Return
+            ElseIf TypeOf F Is FRM_GetStartedDeepEX Then
+                F.Close()
+                Return
+            ElseIf Not TypeOf F Is DeepMainElegant Then
+                Console.WriteLine("DIALOG {0} {1}: {2}", F.GetType().Name, F.Text,
+                                  String.Join(" | ", Descendants(F).Select(Function(c) c.Text).Where(Function(t) t <> "")))
+                Environment.Exit(2)
+            End If
+        Next
+        Dim W = Shown.OfType(Of DeepMainElegant)().FirstOrDefault()
+        If W Is Nothing Then Return
+        Probe.Stop()
+        Dim Ribbon = CType(W.Controls.Find("Ribbon1", True)(0), TabControl)
+        Dim All = Descendants(Ribbon).ToList()
+        Dim Tree = W.Controls.Find("TREE_ALL", True)(0)
+        Dim Drawing = W.Controls.Find("TabControlDesignSection", True)(0)
+        Console.WriteLine("MAINWINDOW tabs={0} groups={1} buttons={2} tree={3} drawing={4}",
+                          Ribbon.TabPages.Count, All.OfType(Of Elegant.Ui.RibbonGroup)().Count(),
+                          All.OfType(Of ButtonBase)().Count(), Tree.Created And Tree.Visible, Drawing.Created And Drawing.Visible)
+        AddHandler W.FormClosed, Sub() Console.WriteLine("MAINWINDOW closed")
+        ' The window shows itself modally: a dialog result ends it. (Mono's Close validates every
+        ' control of the window, where Windows validates only the active one.)
+        W.DialogResult = DialogResult.Cancel
+    End Sub
+
+    Private Iterator Function Descendants(C As Control) As IEnumerable(Of Control)
+        For Each Child As Control In C.Controls
+            Yield Child
+            For Each D In Descendants(Child)
+                Yield D
+            Next
+        Next
+    End Function
+
+End Module

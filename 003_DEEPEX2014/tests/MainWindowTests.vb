@@ -1,0 +1,35 @@
+''' <summary>
+''' The main window, built by the program's start behind the licence check (MainWindowRun, run as
+''' its own process because the window shows itself modally and the program keeps its state in modules).
+''' </summary>
+Public Class MainWindowTests
+
+    <Fact>
+    Public Sub MainWindowShowsItsRibbonTreeAndDrawingAreaAndCloses()
+        Dim Dir = AppDomain.CurrentDomain.BaseDirectory
+        Dim Info As New ProcessStartInfo("mono", "App.Tests.exe") With {
+            .WorkingDirectory = Dir, .UseShellExecute = False, .RedirectStandardOutput = True}
+        Info.EnvironmentVariables("MONO_IOMAP") = "all"
+        ' a home of its own: the program keeps its first-start answers and temporary files in the
+        ' user's documents folder
+        Dim Home = IO.Path.Combine(IO.Path.GetTempPath(), "mainwindow-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(Home)
+        Info.EnvironmentVariables("HOME") = Home
+        Using P = Process.Start(Info)
+            Dim Output = P.StandardOutput.ReadToEndAsync()
+            Dim Ended = P.WaitForExit(180000)
+            If Not Ended Then P.Kill()
+            Assert.True(Ended, "the main window did not close")
+            Dim Line = Output.Result.Split({vbLf}, StringSplitOptions.None).FirstOrDefault(Function(L) L.StartsWith("MAINWINDOW"))
+            Assert.True(Line IsNot Nothing, Output.Result)
+            Dim V = Line.Split(" "c).Skip(1).ToDictionary(Function(S) S.Split("="c)(0), Function(S) S.Split("="c)(1).Trim())
+            Assert.True(CInt(V("tabs")) > 0 AndAlso CInt(V("groups")) > 0 AndAlso CInt(V("buttons")) > 0, Line)
+            Assert.Equal("True", V("tree"))
+            Assert.Equal("True", V("drawing"))
+            Assert.Contains("MAINWINDOW closed", Output.Result)
+            Assert.Equal(0, P.ExitCode)
+        End Using
+        IO.Directory.Delete(Home, True)
+    End Sub
+
+End Class
