@@ -46,9 +46,10 @@ Module MainWindowRun
         Dim All = Descendants(Ribbon).ToList()
         Dim Tree = W.Controls.Find("TREE_ALL", True)(0)
         Dim Drawing = W.Controls.Find("TabControlDesignSection", True)(0)
-        Console.WriteLine("MAINWINDOW tabs={0} groups={1} buttons={2} tree={3} drawing={4}",
+        Console.WriteLine("MAINWINDOW tabs={0} groups={1} buttons={2} tree={3} treenodes={4} drawing={5}",
                           Ribbon.TabPages.Count, All.OfType(Of Elegant.Ui.RibbonGroup)().Count(),
-                          All.OfType(Of ButtonBase)().Count(), Tree.Created And Tree.Visible, Drawing.Created And Drawing.Visible)
+                          All.OfType(Of ButtonBase)().Count(), Tree.Created And Tree.Visible,
+                          CType(Tree, TreeView).GetNodeCount(True), Drawing.Created And Drawing.Visible)
         AddHandler W.FormClosed, Sub() Console.WriteLine("MAINWINDOW closed")
         ' The window shows itself modally: a dialog result ends it. (Mono's Close validates every
         ' control of the window, where Windows validates only the active one.)

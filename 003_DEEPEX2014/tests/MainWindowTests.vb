@@ -25,6 +25,7 @@ Public Class MainWindowTests
             Dim V = Line.Split(" "c).Skip(1).ToDictionary(Function(S) S.Split("="c)(0), Function(S) S.Split("="c)(1).Trim())
             Assert.True(CInt(V("tabs")) > 0 AndAlso CInt(V("groups")) > 0 AndAlso CInt(V("buttons")) > 0, Line)
             Assert.Equal("True", V("tree"))
+            Assert.True(CInt(V("treenodes")) > 0, Line)
             Assert.Equal("True", V("drawing"))
             Assert.Contains("MAINWINDOW closed", Output.Result)
             Assert.Equal(0, P.ExitCode)

@@ -232,6 +232,18 @@ Partial Class DeepMainElegant
         Me.Tool_Backfill = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Backfill", .Text = "Backfill"}
         Me.Tool_AutoDesign = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_AutoDesign", .Text = "AutoDesign"}
         Me.TREE_ALL = New System.Windows.Forms.TreeView() With {.Name = "TREE_ALL", .Dock = System.Windows.Forms.DockStyle.Fill}
+        ' The project tree's folders, addressed by position in Update_GenTree (ModMain): roots 0-9 and their fixed sub-folders.
+        Me.TREE_ALL.Nodes.AddRange(New System.Windows.Forms.TreeNode() {
+            New System.Windows.Forms.TreeNode("Design Sections"),
+            New System.Windows.Forms.TreeNode("Soils"),
+            New System.Windows.Forms.TreeNode("Borings"),
+            New System.Windows.Forms.TreeNode("Materials", New System.Windows.Forms.TreeNode() {New System.Windows.Forms.TreeNode("Steel"), New System.Windows.Forms.TreeNode("Concrete"), New System.Windows.Forms.TreeNode("Rebar Steel"), New System.Windows.Forms.TreeNode("User Materials"), New System.Windows.Forms.TreeNode("Timber")}),
+            New System.Windows.Forms.TreeNode("Wall Sections"),
+            New System.Windows.Forms.TreeNode("Supports", New System.Windows.Forms.TreeNode() {New System.Windows.Forms.TreeNode("Tiebacks"), New System.Windows.Forms.TreeNode("Struts"), New System.Windows.Forms.TreeNode("Slabs"), New System.Windows.Forms.TreeNode("Helical Anchors"), New System.Windows.Forms.TreeNode("Wale Sections"), New System.Windows.Forms.TreeNode("Wale Supports"), New System.Windows.Forms.TreeNode("Timber Lagging"), New System.Windows.Forms.TreeNode("Concrete Lagging")}),
+            New System.Windows.Forms.TreeNode("Footings"),
+            New System.Windows.Forms.TreeNode("Buildings"),
+            New System.Windows.Forms.TreeNode("Surface Loads", New System.Windows.Forms.TreeNode() {New System.Windows.Forms.TreeNode("Uniform Area Surcharges"), New System.Windows.Forms.TreeNode("Point Loads"), New System.Windows.Forms.TreeNode("Vehicles"), New System.Windows.Forms.TreeNode("Surcharge Grids")}),
+            New System.Windows.Forms.TreeNode("3D Items", New System.Windows.Forms.TreeNode() {New System.Windows.Forms.TreeNode("Nodes"), New System.Windows.Forms.TreeNode("Variable Nodes"), New System.Windows.Forms.TreeNode("Perimeters"), New System.Windows.Forms.TreeNode("Surfaces"), New System.Windows.Forms.TreeNode("Wall Perimeters"), New System.Windows.Forms.TreeNode("Wale Segments"), New System.Windows.Forms.TreeNode("Anchors"), New System.Windows.Forms.TreeNode("Struts"), New System.Windows.Forms.TreeNode("Slabs")})})
         Me.SplitContainerCenter = New System.Windows.Forms.SplitContainer() With {.Name = "SplitContainerCenter", .Dock = System.Windows.Forms.DockStyle.Fill}
         Me.TabControlDesignSection = New System.Windows.Forms.TabControl() With {.Name = "TabControlDesignSection", .Dock = System.Windows.Forms.DockStyle.Fill}
         Me.ApplicationMenu1 = New Elegant.Ui.ApplicationMenu()
@@ -2160,7 +2172,7 @@ Partial Class DeepMainElegant
         Me.RibbonGroup65.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label19, Me.CBX_DrawItemToGraphics})
         Me.RibbonGroup66.Controls.AddRange(New System.Windows.Forms.Control() {Me.MNU_Gen3D, Me.RBTN_CostOptions, Me.CHK_Cost_Calc, Me.CHK_Schedule_Use, Me.RBTN_Crews, Me.RBTN_StageTimes, Me.RBTN_Expenses, Me.ListBoringDS, Me.RTXT_SurfaceEL_EL, Me.RTXT_SurfaceEL_Center, Me.RTXT_SurfaceEL_R, Me.Separator6, Me.RibbonDrop_SurfaceOptions, Me.RTXT_Water_Left, Me.RTXT_Water_Center, Me.RTXT_Water_Right, Me.BTN_Stage_Add, Me.Label1, Me.RibbonDrop_DrainedMode, Me.Panel4, Me.ButtonGroup1, Me.RBTN_Show_CF, Me.RBTN_Show_Dim, Me.RBTN_Show_Assumptions, Me.RBTN_ShowXY, Me.btnAxesOn2, Me.RBTN_Snap, Me.RBTN_ZoomIn, Me.RBTN_ZoomOut, Me.RBTN_ZoomAll, Me.ButtonGroup2, Me.LabelCalculate, Me.listMeasurementUnits, Me.listLanguages, Me.LAB_L2, Me.LAB_L5})
         Me._PanelMain.Controls.AddRange(New System.Windows.Forms.Control() {Me.SplitContainerMain})
-        Me.SplitContainerMain.Panel1.Controls.AddRange(New System.Windows.Forms.Control() {Me.ToolStrip1, Me.TREE_ALL})
+        Me.SplitContainerMain.Panel1.Controls.AddRange(New System.Windows.Forms.Control() {Me.TREE_ALL, Me.ToolStrip1})
         Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Tool_select, Me.Tool_Erase, Me.Tool_Split, Me.Tool_Tieback, Me.Tool_Strut, Me.Tool_Raker, Me.Tool_Slab, Me.Tool_FixedSupport, Me.Tool_Spring, Me.Tool_Surcharge, Me.Tool_PointLoad, Me.Tool_AddWallSurcharge, Me.Tool_AddWallLineLoad, Me.Tool_DrawLine, Me.Tool_Footing, Me.Tool_AddBldg, Me.Tool_Excavate, Me.Tool_Backfill, Me.Tool_AutoDesign})
         Me.SplitContainerMain.Panel2.Controls.AddRange(New System.Windows.Forms.Control() {Me.SplitContainerCenter})
         Me.SplitContainerCenter.Panel1.Controls.AddRange(New System.Windows.Forms.Control() {Me.TabControlDesignSection})
