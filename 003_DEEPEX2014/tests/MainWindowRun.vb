@@ -4,10 +4,9 @@ Imports DEEPEX2014
 ''' The program's development start, run as its own process by MainWindowTests: behind the licence
 ''' check (VersionRelease False, as the development build sets it), the program's Sub Main builds the
 ''' main window, which shows itself modally. A timer answers the first start's dialogs as a user
-''' does (the country settings and the analysis method with their
-''' defaults, the getting-started choice closed), then reads what the
-''' main window shows, prints it and closes it. Any other window that comes up is printed and ends
-''' the run with exit code 2.
+''' does (the country settings and the analysis method with their defaults, the getting-started
+''' choice closed), then reads what the main window shows, prints it and closes it; the program then
+''' ends by itself. Any other window that comes up is printed and ends the run with exit code 2.
 ''' </summary>
 Module MainWindowRun
 
@@ -18,7 +17,6 @@ Module MainWindowRun
         ModMain.VersionRelease = False
         Probe.Start()
         DeepMainElegant.Main(New String() {})
-        Environment.Exit(0)
     End Sub
 
     Private Sub Probe_Tick(sender As Object, e As EventArgs) Handles Probe.Tick
