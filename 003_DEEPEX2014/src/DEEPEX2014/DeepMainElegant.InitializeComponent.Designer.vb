@@ -1,5 +1,6 @@
 ' Generated from the declarations of the designer parts (Friend WithEvents X As T): each control is created,
 ' named, captioned from its name and placed in the container declared before it. Handles clauses wire the events.
+' A control whose code writes its caption as Tag & value carries the caption from its name in Tag.
 Namespace DEEPEX2014
 Partial Class DeepMainElegant
 
@@ -72,11 +73,11 @@ Partial Class DeepMainElegant
         Me.Label7 = New Elegant.Ui.Label() With {.Name = "Label7", .Text = "Label7"}
         Me.Label5 = New Elegant.Ui.Label() With {.Name = "Label5", .Text = "Label5"}
         Me.Label6 = New Elegant.Ui.Label() With {.Name = "Label6", .Text = "Label6"}
-        Me.RibbonDrop_EQ_Method = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_EQ_Method", .Text = "EQ Method"}
+        Me.RibbonDrop_EQ_Method = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_EQ_Method", .Text = "EQ Method", .Tag = "EQ Method: "}
         Me.RibbonButton6 = New Elegant.Ui.ToggleButton() With {.Name = "RibbonButton6", .Text = "RibbonButton6"}
         Me.CHK_EQ_FromHexc = New Elegant.Ui.CheckBox() With {.Name = "CHK_EQ_FromHexc", .Text = "EQ FromHexc"}
         Me.RTXT_EQ_B = New Elegant.Ui.TextBox() With {.Name = "RTXT_EQ_B"}
-        Me.RBTN_EQ_PAR_Water = New Elegant.Ui.DropDown() With {.Name = "RBTN_EQ_PAR_Water", .Text = "EQ PAR Water"}
+        Me.RBTN_EQ_PAR_Water = New Elegant.Ui.DropDown() With {.Name = "RBTN_EQ_PAR_Water", .Text = "EQ PAR Water", .Tag = "EQ PAR Water: "}
         Me.RBTN_EQ_EditParatie = New Elegant.Ui.Button() With {.Name = "RBTN_EQ_EditParatie", .Text = "EQ EditParatie"}
         Me.RibbonGroup28 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup28", .Text = "RibbonGroup28"}
         Me.RibbonGroup29 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup29", .Text = "RibbonGroup29"}
@@ -90,16 +91,16 @@ Partial Class DeepMainElegant
         Me.Label15 = New Elegant.Ui.Label() With {.Name = "Label15", .Text = "Label15"}
         Me.Separator5 = New Elegant.Ui.Separator() With {.Name = "Separator5"}
         Me.RibbonDrop_Wall1_D = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_Wall1_D", .Text = "Wall1 D"}
-        Me.RibbonDrop_Drive_FrictionMode = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_Drive_FrictionMode", .Text = "Drive FrictionMode"}
-        Me.RibbonDrop_RES_FrictionMode = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_RES_FrictionMode", .Text = "RES FrictionMode"}
+        Me.RibbonDrop_Drive_FrictionMode = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_Drive_FrictionMode", .Text = "Drive FrictionMode", .Tag = "Drive FrictionMode: "}
+        Me.RibbonDrop_RES_FrictionMode = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_RES_FrictionMode", .Text = "RES FrictionMode", .Tag = "RES FrictionMode: "}
         Me.RTXT_Wall1_D = New Elegant.Ui.TextBox() With {.Name = "RTXT_Wall1_D"}
         Me.Separator4 = New Elegant.Ui.Separator() With {.Name = "Separator4"}
         Me.RibbonDrop_Wall2_D = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_Wall2_D", .Text = "Wall2 D"}
-        Me.RibbonDrop_Drive_FrictionMode2 = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_Drive_FrictionMode2", .Text = "Drive FrictionMode2"}
-        Me.RibbonDrop_RES_FrictionMode2 = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_RES_FrictionMode2", .Text = "RES FrictionMode2"}
+        Me.RibbonDrop_Drive_FrictionMode2 = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_Drive_FrictionMode2", .Text = "Drive FrictionMode2", .Tag = "Drive FrictionMode2: "}
+        Me.RibbonDrop_RES_FrictionMode2 = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_RES_FrictionMode2", .Text = "RES FrictionMode2", .Tag = "RES FrictionMode2: "}
         Me.RTXT_Wall2_D = New Elegant.Ui.TextBox() With {.Name = "RTXT_Wall2_D"}
-        Me.RibbonDrop_SupportModel = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_SupportModel", .Text = "SupportModel"}
-        Me.RibbonDropDown_Cantilever = New Elegant.Ui.DropDown() With {.Name = "RibbonDropDown_Cantilever", .Text = "Down Cantilever"}
+        Me.RibbonDrop_SupportModel = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_SupportModel", .Text = "SupportModel", .Tag = "SupportModel: "}
+        Me.RibbonDropDown_Cantilever = New Elegant.Ui.DropDown() With {.Name = "RibbonDropDown_Cantilever", .Text = "Down Cantilever", .Tag = "Down Cantilever: "}
         Me.RBTN_StageMethods = New Elegant.Ui.Button() With {.Name = "RBTN_StageMethods", .Text = "StageMethods"}
         Me.RibbonGroup_Results_Stability = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_Results_Stability", .Text = "Results Stability"}
         Me.RBTN_Results_WallFS = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_WallFS", .Text = "Results WallFS"}
@@ -153,9 +154,9 @@ Partial Class DeepMainElegant
         Me.RibbonGroup58 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup58", .Text = "RibbonGroup58"}
         Me.RibbonGroup59 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup59", .Text = "RibbonGroup59"}
         Me.RibbonGroup60 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup60", .Text = "RibbonGroup60"}
-        Me.RibbonDrop_SteelCode_Allow = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_SteelCode_Allow", .Text = "SteelCode Allow"}
-        Me.RDROP_STR_Standard = New Elegant.Ui.DropDown() With {.Name = "RDROP_STR_Standard", .Text = "RDROP STR Standard"}
-        Me.RBTN_CONC_Code = New Elegant.Ui.DropDown() With {.Name = "RBTN_CONC_Code", .Text = "CONC Code"}
+        Me.RibbonDrop_SteelCode_Allow = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_SteelCode_Allow", .Text = "SteelCode Allow", .Tag = "SteelCode Allow: "}
+        Me.RDROP_STR_Standard = New Elegant.Ui.DropDown() With {.Name = "RDROP_STR_Standard", .Text = "RDROP STR Standard", .Tag = "RDROP STR Standard: "}
+        Me.RBTN_CONC_Code = New Elegant.Ui.DropDown() With {.Name = "RBTN_CONC_Code", .Text = "CONC Code", .Tag = "CONC Code: "}
         Me.CHK_Use_WallFS = New Elegant.Ui.CheckBox() With {.Name = "CHK_Use_WallFS", .Text = "Use WallFS"}
         Me.CHK_IncludeAxial = New Elegant.Ui.CheckBox() With {.Name = "CHK_IncludeAxial", .Text = "IncludeAxial"}
         Me.RTXT_Wall_STR_FS = New Elegant.Ui.TextBox() With {.Name = "RTXT_Wall_STR_FS"}
@@ -207,7 +208,7 @@ Partial Class DeepMainElegant
         Me.RTXT_Water_Right = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_Water_Right"}
         Me.BTN_Stage_Add = New Elegant.Ui.Button() With {.Name = "BTN_Stage_Add", .Text = "Stage Add"}
         Me.Label1 = New Elegant.Ui.Label() With {.Name = "Label1", .Text = "Label1"}
-        Me.RibbonDrop_DrainedMode = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_DrainedMode", .Text = "DrainedMode"}
+        Me.RibbonDrop_DrainedMode = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_DrainedMode", .Text = "DrainedMode", .Tag = "DrainedMode: "}
         Me._PanelMain = New System.Windows.Forms.Panel() With {.Name = "_PanelMain", .Dock = System.Windows.Forms.DockStyle.Fill}
         Me.SplitContainerMain = New System.Windows.Forms.SplitContainer() With {.Name = "SplitContainerMain", .Dock = System.Windows.Forms.DockStyle.Fill}
         Me.ToolStrip1 = New System.Windows.Forms.ToolStrip() With {.Name = "ToolStrip1"}
@@ -231,6 +232,18 @@ Partial Class DeepMainElegant
         Me.Tool_Backfill = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Backfill", .Text = "Backfill"}
         Me.Tool_AutoDesign = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_AutoDesign", .Text = "AutoDesign"}
         Me.TREE_ALL = New System.Windows.Forms.TreeView() With {.Name = "TREE_ALL", .Dock = System.Windows.Forms.DockStyle.Fill}
+        ' The project tree's folders, addressed by position in Update_GenTree (ModMain): roots 0-9 and their fixed sub-folders.
+        Me.TREE_ALL.Nodes.AddRange(New System.Windows.Forms.TreeNode() {
+            New System.Windows.Forms.TreeNode("Design Sections"),
+            New System.Windows.Forms.TreeNode("Soils"),
+            New System.Windows.Forms.TreeNode("Borings"),
+            New System.Windows.Forms.TreeNode("Materials", New System.Windows.Forms.TreeNode() {New System.Windows.Forms.TreeNode("Steel"), New System.Windows.Forms.TreeNode("Concrete"), New System.Windows.Forms.TreeNode("Rebar Steel"), New System.Windows.Forms.TreeNode("User Materials"), New System.Windows.Forms.TreeNode("Timber")}),
+            New System.Windows.Forms.TreeNode("Wall Sections"),
+            New System.Windows.Forms.TreeNode("Supports", New System.Windows.Forms.TreeNode() {New System.Windows.Forms.TreeNode("Tiebacks"), New System.Windows.Forms.TreeNode("Struts"), New System.Windows.Forms.TreeNode("Slabs"), New System.Windows.Forms.TreeNode("Helical Anchors"), New System.Windows.Forms.TreeNode("Wale Sections"), New System.Windows.Forms.TreeNode("Wale Supports"), New System.Windows.Forms.TreeNode("Timber Lagging"), New System.Windows.Forms.TreeNode("Concrete Lagging")}),
+            New System.Windows.Forms.TreeNode("Footings"),
+            New System.Windows.Forms.TreeNode("Buildings"),
+            New System.Windows.Forms.TreeNode("Surface Loads", New System.Windows.Forms.TreeNode() {New System.Windows.Forms.TreeNode("Uniform Area Surcharges"), New System.Windows.Forms.TreeNode("Point Loads"), New System.Windows.Forms.TreeNode("Vehicles"), New System.Windows.Forms.TreeNode("Surcharge Grids")}),
+            New System.Windows.Forms.TreeNode("3D Items", New System.Windows.Forms.TreeNode() {New System.Windows.Forms.TreeNode("Nodes"), New System.Windows.Forms.TreeNode("Variable Nodes"), New System.Windows.Forms.TreeNode("Perimeters"), New System.Windows.Forms.TreeNode("Surfaces"), New System.Windows.Forms.TreeNode("Wall Perimeters"), New System.Windows.Forms.TreeNode("Wale Segments"), New System.Windows.Forms.TreeNode("Anchors"), New System.Windows.Forms.TreeNode("Struts"), New System.Windows.Forms.TreeNode("Slabs")})})
         Me.SplitContainerCenter = New System.Windows.Forms.SplitContainer() With {.Name = "SplitContainerCenter", .Dock = System.Windows.Forms.DockStyle.Fill}
         Me.TabControlDesignSection = New System.Windows.Forms.TabControl() With {.Name = "TabControlDesignSection", .Dock = System.Windows.Forms.DockStyle.Fill}
         Me.ApplicationMenu1 = New Elegant.Ui.ApplicationMenu()
@@ -774,10 +787,10 @@ Partial Class DeepMainElegant
         Me.Separator1 = New Elegant.Ui.Separator() With {.Name = "Separator1"}
         Me.BTN_EditLoadCombs = New Elegant.Ui.Button() With {.Name = "BTN_EditLoadCombs", .Text = "EditLoadCombs"}
         Me.BTN_LoadCombAssign = New Elegant.Ui.Button() With {.Name = "BTN_LoadCombAssign", .Text = "LoadCombAssign"}
-        Me.RibbonDrop_WaterMode = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_WaterMode", .Text = "WaterMode"}
+        Me.RibbonDrop_WaterMode = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_WaterMode", .Text = "WaterMode", .Tag = "WaterMode: "}
         Me.Separator76 = New Elegant.Ui.Separator() With {.Name = "Separator76"}
         Me.Separator78 = New Elegant.Ui.Separator() With {.Name = "Separator78"}
-        Me.RDROP_AutoTB = New Elegant.Ui.DropDown() With {.Name = "RDROP_AutoTB", .Text = "RDROP AutoTB"}
+        Me.RDROP_AutoTB = New Elegant.Ui.DropDown() With {.Name = "RDROP_AutoTB", .Text = "RDROP AutoTB", .Tag = "RDROP AutoTB: "}
         Me.RibbonDrop_SCODE = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_SCODE", .Text = "SCODE"}
         Me.PopupMenu5 = New Elegant.Ui.PopupMenu()
         Me.RBTM_SCODE_None = New Elegant.Ui.Button() With {.Name = "RBTM_SCODE_None", .Text = "SCODE None"}
@@ -847,7 +860,7 @@ Partial Class DeepMainElegant
         Me.Separator50 = New Elegant.Ui.Separator() With {.Name = "Separator50"}
         Me.Separator84 = New Elegant.Ui.Separator() With {.Name = "Separator84"}
         Me.Separator38 = New Elegant.Ui.Separator() With {.Name = "Separator38"}
-        Me.RibbonDrop_DR_BelowSub = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_DR_BelowSub", .Text = "DR BelowSub"}
+        Me.RibbonDrop_DR_BelowSub = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_DR_BelowSub", .Text = "DR BelowSub", .Tag = "DR BelowSub: "}
         Me.DRP_BEAM_LEM = New Elegant.Ui.DropDown() With {.Name = "DRP_BEAM_LEM", .Text = "BEAM LEM"}
         Me.PopupMenu63 = New Elegant.Ui.PopupMenu()
         Me.Separator85 = New Elegant.Ui.Separator() With {.Name = "Separator85"}
@@ -888,7 +901,7 @@ Partial Class DeepMainElegant
         Me.TOG_Show_Ka_Kp_Searches = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Show_Ka_Kp_Searches", .Text = "Show Ka Kp Searches"}
         Me.MNU_AddNewLinkedSectionToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "MNU_AddNewLinkedSectionToolStripMenuItem", .Text = "AddNewLinkedSection"}
         Me.BTN_DXF = New Elegant.Ui.Button() With {.Name = "BTN_DXF", .Text = "DXF"}
-        Me.DRP_EQ_Mode_TwoWalls = New Elegant.Ui.DropDown() With {.Name = "DRP_EQ_Mode_TwoWalls", .Text = "EQ Mode TwoWalls"}
+        Me.DRP_EQ_Mode_TwoWalls = New Elegant.Ui.DropDown() With {.Name = "DRP_EQ_Mode_TwoWalls", .Text = "EQ Mode TwoWalls", .Tag = "EQ Mode TwoWalls: "}
         Me.PopupMenu65 = New Elegant.Ui.PopupMenu()
         Me.TOG_EQ_2_AUTO = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EQ_2_AUTO", .Text = "EQ 2 AUTO"}
         Me.TOG_EQ_2_LEFT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EQ_2_LEFT", .Text = "EQ 2 LEFT"}
@@ -2106,10 +2119,10 @@ Partial Class DeepMainElegant
         Me.RTXT_EQ_Ax = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_EQ_Ax"}
         Me.RTXT_EQ_Az = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_EQ_Az"}
         Me.TOG_Settle_Calc = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Settle_Calc", .Text = "Settle Calc"}
-        Me.RibbonDrop_Drive = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_Drive", .Text = "Drive"}
-        Me.RibbonDrop_Resist = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_Resist", .Text = "Resist"}
-        Me.RibbonDrop_AnalysisType = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_AnalysisType", .Text = "AnalysisType"}
-        Me.LABEL_SOILCODE = New Elegant.Ui.Label() With {.Name = "LABEL_SOILCODE", .Text = "EL SOILCODE"}
+        Me.RibbonDrop_Drive = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_Drive", .Text = "Drive", .Tag = "Drive: "}
+        Me.RibbonDrop_Resist = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_Resist", .Text = "Resist", .Tag = "Resist: "}
+        Me.RibbonDrop_AnalysisType = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_AnalysisType", .Text = "AnalysisType", .Tag = "AnalysisType: "}
+        Me.LABEL_SOILCODE = New Elegant.Ui.Label() With {.Name = "LABEL_SOILCODE", .Text = "EL SOILCODE", .Tag = "EL SOILCODE: "}
         Me.RBTN_DriveFluidPressures = New Elegant.Ui.Button() With {.Name = "RBTN_DriveFluidPressures", .Text = "DriveFluidPressures"}
         Me.TXT_Tieback_FS_STR = New Elegant.Ui.TextBox() With {.Name = "TXT_Tieback_FS_STR"}
         Me.btnDrawWalerBeam2 = New Elegant.Ui.ToggleButton() With {.Name = "btnDrawWalerBeam2", .Text = "DrawWalerBeam2"}
@@ -2159,7 +2172,7 @@ Partial Class DeepMainElegant
         Me.RibbonGroup65.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label19, Me.CBX_DrawItemToGraphics})
         Me.RibbonGroup66.Controls.AddRange(New System.Windows.Forms.Control() {Me.MNU_Gen3D, Me.RBTN_CostOptions, Me.CHK_Cost_Calc, Me.CHK_Schedule_Use, Me.RBTN_Crews, Me.RBTN_StageTimes, Me.RBTN_Expenses, Me.ListBoringDS, Me.RTXT_SurfaceEL_EL, Me.RTXT_SurfaceEL_Center, Me.RTXT_SurfaceEL_R, Me.Separator6, Me.RibbonDrop_SurfaceOptions, Me.RTXT_Water_Left, Me.RTXT_Water_Center, Me.RTXT_Water_Right, Me.BTN_Stage_Add, Me.Label1, Me.RibbonDrop_DrainedMode, Me.Panel4, Me.ButtonGroup1, Me.RBTN_Show_CF, Me.RBTN_Show_Dim, Me.RBTN_Show_Assumptions, Me.RBTN_ShowXY, Me.btnAxesOn2, Me.RBTN_Snap, Me.RBTN_ZoomIn, Me.RBTN_ZoomOut, Me.RBTN_ZoomAll, Me.ButtonGroup2, Me.LabelCalculate, Me.listMeasurementUnits, Me.listLanguages, Me.LAB_L2, Me.LAB_L5})
         Me._PanelMain.Controls.AddRange(New System.Windows.Forms.Control() {Me.SplitContainerMain})
-        Me.SplitContainerMain.Panel1.Controls.AddRange(New System.Windows.Forms.Control() {Me.ToolStrip1, Me.TREE_ALL})
+        Me.SplitContainerMain.Panel1.Controls.AddRange(New System.Windows.Forms.Control() {Me.TREE_ALL, Me.ToolStrip1})
         Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Tool_select, Me.Tool_Erase, Me.Tool_Split, Me.Tool_Tieback, Me.Tool_Strut, Me.Tool_Raker, Me.Tool_Slab, Me.Tool_FixedSupport, Me.Tool_Spring, Me.Tool_Surcharge, Me.Tool_PointLoad, Me.Tool_AddWallSurcharge, Me.Tool_AddWallLineLoad, Me.Tool_DrawLine, Me.Tool_Footing, Me.Tool_AddBldg, Me.Tool_Excavate, Me.Tool_Backfill, Me.Tool_AutoDesign})
         Me.SplitContainerMain.Panel2.Controls.AddRange(New System.Windows.Forms.Control() {Me.SplitContainerCenter})
         Me.SplitContainerCenter.Panel1.Controls.AddRange(New System.Windows.Forms.Control() {Me.TabControlDesignSection})
