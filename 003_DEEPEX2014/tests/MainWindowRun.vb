@@ -5,12 +5,14 @@ Imports DEEPEX2014
 ''' check (VersionRelease False, as the development build sets it), the program's Sub Main builds the
 ''' main window, which shows itself modally. A timer answers the first start's dialogs as a user
 ''' does (the country settings and the analysis method with their defaults, the getting-started
-''' choice closed), then reads what the main window shows, prints it and closes it; the program then
-''' ends by itself. Any other window that comes up is printed and ends the run with exit code 2.
+''' choice closed), then reads what the main window shows, prints it and closes it (not saving the
+''' new project when asked); the program then ends by itself. Any other window that comes up is
+''' printed and ends the run with exit code 2.
 ''' </summary>
 Module MainWindowRun
 
     Private WithEvents Probe As New Timer With {.Interval = 1000}
+    Private Answer As Threading.Timer
 
     <STAThread()>
     Sub Main()
@@ -49,9 +51,19 @@ Module MainWindowRun
                           All.OfType(Of ButtonBase)().Count(), Tree.Created And Tree.Visible,
                           CType(Tree, TreeView).GetNodeCount(True), Drawing.Created And Drawing.Visible)
         AddHandler W.FormClosed, Sub() Console.WriteLine("MAINWINDOW closed")
+        ' Closing asks whether to save the project, in a message box that runs inside this tick: the
+        ' answer is posted to the window's thread.
+        Answer = New Threading.Timer(Sub() W.BeginInvoke(New Action(AddressOf AnswerSaveQuestion)), Nothing, 1000, 1000)
         ' The window shows itself modally: a dialog result ends it. (Mono's Close validates every
         ' control of the window, where Windows validates only the active one.)
         W.DialogResult = DialogResult.Cancel
+    End Sub
+
+    ''' <summary>No, as a user leaving a new project without saving it.</summary>
+    Private Sub AnswerSaveQuestion()
+        For Each F In Application.OpenForms.Cast(Of Form)().Where(Function(M) M.Visible AndAlso M.GetType().Name = "MessageBoxForm").ToList()
+            Descendants(F).OfType(Of Button)().First(Function(B) B.Text.Replace("&", "") = "No").PerformClick()
+        Next
     End Sub
 
     Private Iterator Function Descendants(C As Control) As IEnumerable(Of Control)

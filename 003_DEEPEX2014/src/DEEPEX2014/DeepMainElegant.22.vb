@@ -16,7 +16,7 @@ Partial Public Class DeepMainElegant
             RBTM_Analysis_FEM_LEM.Enabled = False
         End If
     End Sub
-    Private Sub Me_Invalidate(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Me_Invalidate(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Invalidated
 
         Dim TabFound As Boolean
 

@@ -126,7 +126,7 @@ Partial Public Class DeepMainElegant
 
     End Sub
 
-    Private Sub DeepMainElegant_Load(sender As Object, e As EventArgs)
+    Private Sub DeepMainElegant_Load(sender As Object, e As EventArgs) Handles Me.Load
 
         Dim WP As System.Drawing.Point
         WP = New System.Drawing.Point
@@ -261,7 +261,7 @@ Partial Public Class DeepMainElegant
         End Try
     End Sub
 
-    Private Sub DeepMainElegant_Paint(sender As Object, e As PaintEventArgs)
+    Private Sub DeepMainElegant_Paint(sender As Object, e As PaintEventArgs) Handles Me.Paint
         updateSectionListImages()
     End Sub
 
@@ -275,7 +275,7 @@ Partial Public Class DeepMainElegant
     ''' Files are deleted first because Directory.Delete without recursion fails on a non-empty
     ''' folder. Subfolders make it throw, and the error is swallowed.
     ''' </summary>
-    Private Sub DeepMainElegant_FormClosed(sender As Object, e As FormClosedEventArgs)
+    Private Sub DeepMainElegant_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         Try
             If (System.IO.Directory.Exists(DEEPEX2014.Reports.xmlPath)) Then
                 Dim files() As String
@@ -447,14 +447,14 @@ Partial Public Class DeepMainElegant
 
     End Sub
 
-    Private Sub Me_KeyPressed(sender As Object, e As KeyPressEventArgs)
+    Private Sub Me_KeyPressed(sender As Object, e As KeyPressEventArgs) Handles Me.KeyPress
         Dim testStr As String = e.ToString
     End Sub
 
     ''' <summary>
     ''' The log is closed first, before the prompt can cancel or end this handler.
     ''' </summary>
-    Private Sub Me_Close(sender As Object, e As FormClosingEventArgs)
+    Private Sub Me_Close(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
 
         Dim str1 As String
         Dim str2 As String

@@ -560,7 +560,7 @@ L0:
 
     End Sub
 
-    Private Sub DeepMainElegant_ResizeEnd(sender As Object, e As EventArgs)
+    Private Sub DeepMainElegant_ResizeEnd(sender As Object, e As EventArgs) Handles Me.ResizeEnd
         ' For example, height 600, button 40 and label 20 give 600 - 40 - 50 = 510. The Max keeps
         ' the splitter at 10 or more.
         SplitContainerCenter.SplitterDistance = Math.Max(SplitContainerCenter.Height - btnCalcAll.Height - LabelCalculate.Height * 2.5, 10)
