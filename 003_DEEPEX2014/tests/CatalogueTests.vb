@@ -118,12 +118,17 @@ Public Class CatalogueTests
     End Sub
 
     <Fact>
-    Public Sub PipeListLabelsThePipesOfTheChosenStandard()
-        Dim cbx As New ComboBox
-        MOD_SteelBeams.UpdatePipeListFromDB(vbTab, cbx, 1)
-        Assert.Equal({"PP4.500x0.237 (NOM 4 STD)", "PP6.625x0.280 (NOM 6 STD)", "PP8.625x0.322 (NOM 8 STD)", "PP12.750x0.375 (NOM 12 STD)"}, cbx.Items.Cast(Of String))
-        cbx.Items.Clear()
-        MOD_SteelBeams.UpdatePipeListFromDB(vbTab, cbx, 3)
-        Assert.Equal("PM219.1x8.0", cbx.Items(0))
+    Public Sub PipePickedFromTheListGivesItsDiameterAndWall()
+        Dim got As String = Nothing
+        OpenDialog("FRM_SteelBeam",
+            Sub(f)
+                Dim cb As ComboBox = M(f, "CBX_Pipe")
+                ' a project of every size standard lists the US and the EN pipes
+                Assert.Equal(8, cb.Items.Count)
+                cb.SelectedIndex = cb.Items.IndexOf("PP8.625x0.322 (NOM 8 STD)")
+                got = M(f, "TXT_D").Text & " " & M(f, "TXT_Tw").Text & " " & M(f, "TXT_Ixx").Text
+            End Sub, New MOD_SteelBeams.SteelBeam, True, True, True, False)
+        ' NPS 8 standard weight: OD 8.625 in, wall 0.322 in, I 72.5 in4
+        Assert.Equal("8.625 0.322 72.49", got)
     End Sub
 End Class
