@@ -288,7 +288,7 @@ Partial Friend Class systematicInteractor
     ''' </summary>
     Public Sub RunAnalysis(ByVal nsection As Integer, ByVal analysisUrl As String, ByVal ModelUrl As String, ByVal PostProcessingUrl As String, ByRef DS As MOD_DesignSectionClass.DesignSection, ByRef FEMengineDIR As String, ByRef algorithm As Integer, ByRef combinealgos As Integer, ByRef onlyflow As Boolean, ByRef continueAnalysis As Boolean)
         Dim processStartInfo As New ProcessStartInfo
-        processStartInfo.FileName = FEMengineDIR & "FEMengine.exe"
+        processStartInfo.FileName = (FEMengineDIR & "FEMengine.exe").Replace("\"c, IO.Path.DirectorySeparatorChar) ' under Mono a "\" in the program's path moves its folder, where it looks for its libraries
         If onlyflow = True Then
             processStartInfo.Arguments = """" + ModelUrl + """ " + """" + PostProcessingUrl + """ " & algorithm & " " & combinealgos & " runOnlyFlow "
         Else
@@ -309,7 +309,7 @@ Partial Friend Class systematicInteractor
             End If
 
         End If
-        processStartInfo.WorkingDirectory = analysisUrl
+        processStartInfo.WorkingDirectory = analysisUrl.TrimEnd("\"c)
         processStartInfo.WindowStyle = ProcessWindowStyle.Normal
         Dim femProcess As System.Diagnostics.Process = System.Diagnostics.Process.Start(processStartInfo)
         ' A Process that was started is waited on here without a timeout, so the caller is blocked

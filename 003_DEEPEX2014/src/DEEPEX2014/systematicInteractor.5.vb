@@ -143,7 +143,7 @@ loopContinue:
         ' directory.
         startInfo.Arguments = "MeshInput.geo -2 -o MeshOutput.msh -2"   'There was a bug with a building in 3d where meshing was failing.
         'adding in the -2 made a meshing mistake in gmsh but not there.  I don't know why using a different code base would cause a mesh problem.  but this fixes it
-        startInfo.WorkingDirectory = meshDir
+        startInfo.WorkingDirectory = meshDir.TrimEnd("\"c)
 
         startInfo.WindowStyle = ProcessWindowStyle.Normal
         Dim exeProcess As Process = Process.Start(startInfo)
