@@ -1,0 +1,70 @@
+Imports System.Reflection
+Imports DEEPEX2014
+
+''' <summary>
+''' The 2D finite-element analysis of a design section as the program runs it (behind the FEM
+''' module's licence check): DesignSection.PerformFEM meshes the section with gmsh, writes the
+''' model, runs part 002's FEMengine.exe from the FEMsolver folder and reads the results back.
+''' </summary>
+Public Class FEM2DAnalysisTests
+
+    <Fact(Skip:="needs FEMengine in the development layout's FEMsolver folder and TXTdata's two cost files (a missing one stops File > New at a message box)")>
+    Public Sub NewProjectsSectionIsAnalysedByTheEngineAndItsResultsReadBack()
+        ' The program's start: its folder (the development layout: the program in <folder>\bin),
+        ' its temporary folders (redirected to a fresh folder by usertempfolder.txt), gmsh copied to
+        ' the temporary GMSH folder, the unit conversions and default codes, then File > New's
+        ' project with its default wall, soils and stages.
+        ModMain.VersionRelease = False
+        ParentDirectory = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..")) & "\"
+        Dim main = Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(DeepMainElegant))
+        Dim run = Sub(name As String, a As Object()) GetType(DeepMainElegant).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main, a)
+        Dim temp = IO.Path.Combine(IO.Path.GetTempPath(), "FEM2D" & Guid.NewGuid.ToString("N"))
+        IO.File.WriteAllText(ParentDirectory & "usertempfolder.txt", temp)
+        Try
+            ExamineTemporaryFileDirectory()
+        Finally
+            IO.File.Delete(ParentDirectory & "usertempfolder.txt")
+        End Try
+        run("CopyApropriateGmshToTemp", {})
+        SetDefaultWallTypeClasses()
+        SetNewUnitConversions(UnitConvert)
+        SetDefaultConcreteCodes()
+        ' CreateNewProject(Project3D.DesignSections, True, False, Project3D) as the start calls it: the
+        ' array is handed over by reference (reflection's Invoke would hand over a copy).
+        Dim newProject As New Emit.DynamicMethod("NewProject", Nothing, {GetType(DeepMainElegant)}, GetType(DeepMainElegant), True)
+        Dim il = newProject.GetILGenerator()
+        il.Emit(Emit.OpCodes.Ldarg_0)
+        il.Emit(Emit.OpCodes.Ldsfld, GetType(MOD_3D_Project).GetField("Project3D"))
+        il.Emit(Emit.OpCodes.Ldflda, GetType(MOD_3D_Project.Project3D_Deep).GetField("DesignSections"))
+        il.Emit(Emit.OpCodes.Ldc_I4_1)
+        il.Emit(Emit.OpCodes.Ldc_I4_0)
+        il.Emit(Emit.OpCodes.Ldsflda, GetType(MOD_3D_Project).GetField("Project3D"))
+        il.Emit(Emit.OpCodes.Call, GetType(DeepMainElegant).GetMethod("CreateNewProject", BindingFlags.NonPublic Or BindingFlags.Instance))
+        il.Emit(Emit.OpCodes.Ret)
+        newProject.Invoke(Nothing, {main})
+        Dim DS = Project3D.DesignSections(0)
+        ' FEM chosen for the section, and what the calculation (DeepCalculator.CalculateALLnew) does
+        ' to it before PerformFEM: the model bottom below the wall tip, the wall results, the walls
+        ' active by stage, the support results, the wall's elevations and result arrays.
+        DS.UseFE = True
+        ' The soils held elastic by a cohesion (and undrained strength) far above their stresses:
+        ' the engine's frictional laws don't converge in the greenfield stage yet.
+        For Each s In Project3D.Soils
+            s.c = 100000000.0
+            s.Su = 100000000.0
+        Next
+        DS.ExamineWallBottomAndModelDimensions(Project3D)
+        DS.PassWallInstanceToResultsAllWalls(Project3D)
+        DS.SetStageWallActivations()
+        REDIM_Support_Results(DS.GetNumberOfStages, DS.Supports, False, Project3D.Slabs, Project3D.GeneralInfo)
+        SetUpWallElevationsNew(DS.Supports, DS.Staging(0), Project3D.Borings(DS.BoringIndex), DS, 0, True, Project3D)
+        RedimensionWallParameters(DS.Staging(0).Wres, DS.GetNumberOfStages, DS, True, 0, 0, DS.Staging(0).MyWall, Project3D)
+
+        DS.PerformFEM(0, DS, Project3D.Soils, Nothing)
+
+        ' The engine ends with -1 when every stage is solved: every stage of the wall is calculated
+        ' with results.
+        Assert.All(DS.Staging(0).S, Sub(s) Assert.True(s.FEM_IsCalculated AndAlso s.FEM_ResultsAvailable))
+        Assert.True(DS.IsCalculated)
+    End Sub
+End Class
