@@ -8,7 +8,7 @@ Imports DEEPEX2014
 ''' </summary>
 Public Class FEM2DAnalysisTests
 
-    <Fact(Skip:="needs FEMengine in the development layout's FEMsolver folder and TXTdata's two cost files (a missing one stops File > New at a message box)")>
+    <Fact>
     Public Sub NewProjectsSectionIsAnalysedByTheEngineAndItsResultsReadBack()
         ' The program's start: its folder (the development layout: the program in <folder>\bin),
         ' its temporary folders (redirected to a fresh folder by usertempfolder.txt), gmsh copied to
