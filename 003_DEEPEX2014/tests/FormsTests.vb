@@ -371,8 +371,8 @@ Public Class FormsTests
 
     ''' <summary>
     ''' Every form and user control of the program with a parameterless constructor is built;
-    ''' only a missing resource counts (no .resx embedded under the name the form asks for, or a
-    ''' key the designer code reads missing from it). Dialogs that constructors show are closed.
+    ''' only a missing or unreadable resource counts (no .resx embedded under the name the form asks for, or a
+    ''' key the designer code reads missing from it or not of the type it reads). Dialogs that constructors show are closed.
     ''' </summary>
     <Fact>
     Public Sub NoFormFailsToOpenForAMissingResource()
@@ -411,14 +411,22 @@ Public Class FormsTests
 
     ''' <summary>
     ''' No .resx under the asked name throws MissingManifestResourceException; under Mono a key missing
-    ''' from it gives Nothing, which the designer code's Items.AddRange refuses (ArgumentNullException).
+    ''' from it gives Nothing, which the designer code's Items.AddRange refuses (ArgumentNullException);
+    ''' a placeholder of another type than the designer code casts it to fails the cast (InvalidCastException);
+    ''' one whose data the reader or the ImageList can't take (a bad image, a stream with fewer images
+    ''' than the keys set on it) throws an ArgumentException or IndexOutOfRangeException from there.
     ''' </summary>
     Private Shared Function IsMissingResource(e As Exception) As Boolean
         While e IsNot Nothing
             If TypeOf e Is Resources.MissingManifestResourceException Then Return True
-            If TypeOf e Is ArgumentNullException Then
-                Dim own = New Diagnostics.StackTrace(e).GetFrames.FirstOrDefault(Function(fr) fr.GetMethod.DeclaringType IsNot Nothing AndAlso fr.GetMethod.DeclaringType.Assembly Is GetType(DLG_ColorSelector).Assembly)
-                If own IsNot Nothing AndAlso own.GetMethod.Name.StartsWith("InitializeComponent") Then Return True
+            Dim frames = If(New Diagnostics.StackTrace(e).GetFrames, {}).Where(Function(fr) fr.GetMethod?.DeclaringType IsNot Nothing).ToList
+            Dim own = frames.FirstOrDefault(Function(fr) fr.GetMethod.DeclaringType.Assembly Is GetType(DLG_ColorSelector).Assembly)
+            If own IsNot Nothing AndAlso own.GetMethod.Name.StartsWith("InitializeComponent") Then
+                If TypeOf e Is ArgumentNullException OrElse TypeOf e Is InvalidCastException Then Return True
+                If (TypeOf e Is ArgumentException OrElse TypeOf e Is IndexOutOfRangeException) AndAlso frames.Any(
+                    Function(fr) fr.GetMethod.DeclaringType.FullName.StartsWith("System.Resources.") OrElse
+                        fr.GetMethod.DeclaringType.FullName.StartsWith("System.Windows.Forms.ImageList") OrElse
+                        fr.GetMethod.DeclaringType Is GetType(ComponentModel.ComponentResourceManager)) Then Return True
             End If
             e = e.InnerException
         End While
