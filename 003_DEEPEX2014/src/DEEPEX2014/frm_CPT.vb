@@ -8,7 +8,6 @@ Imports DEEPEX2014.MOD_ImportCPT
 Imports DEEPEX2014.MOD_Localization
 Imports DEEPEX2014.modReaders
 Imports DEEPEX2014.MOD_Soils
-Imports Elegant.Ui
 Namespace DEEPEX2014
 Partial Class FRM_CPT
     Inherits System.Windows.Forms.Form
