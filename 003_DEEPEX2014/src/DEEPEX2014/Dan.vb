@@ -255,10 +255,10 @@ Public Class FEManalysis
         Dim args As String
 
         Dim start As New ProcessStartInfo()
-        start.FileName = FEMengineDir + "FEMengine.exe"
+        start.FileName = (FEMengineDir + "FEMengine.exe").Replace("\"c, IO.Path.DirectorySeparatorChar) ' as systematicInteractor.RunAnalysis: under Mono a "\" in the path moves the engine's folder
         args = """" & modelurl & """ """ & OUTurl & """ " & anaysistype
         start.Arguments = args
-        start.WorkingDirectory = execurl
+        start.WorkingDirectory = execurl.TrimEnd("\"c)
         start.WindowStyle = ProcessWindowStyle.Hidden
 
         Dim FEMenginer = Process.Start(start)

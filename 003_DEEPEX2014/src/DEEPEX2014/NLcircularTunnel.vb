@@ -742,10 +742,10 @@ Class NLcircularTunnel
 
     Public Sub RunAnalysis(analysisUrl As String, ModelUrl As String, PostProcessingUrl As String, ByRef FEMengineDIR As String, ByRef algorithm As Integer, ByRef combinealgos As Integer)
         Dim Info As New ProcessStartInfo
-        Info.FileName = FEMengineDIR & "FEMengine.exe"
+        Info.FileName = (FEMengineDIR & "FEMengine.exe").Replace("\"c, IO.Path.DirectorySeparatorChar) ' as systematicInteractor.RunAnalysis: under Mono a "\" in the path moves the engine's folder
         ' Paths are quoted so that folders containing spaces stay single arguments.
         Info.Arguments = """" & ModelUrl & """" & " " & """" & PostProcessingUrl & """" & " " & algorithm & " " & combinealgos
-        Info.WorkingDirectory = analysisUrl
+        Info.WorkingDirectory = analysisUrl.TrimEnd("\"c)
         Info.WindowStyle = ProcessWindowStyle.Normal
 
         Dim exproc As Process = Process.Start(Info)

@@ -185,7 +185,7 @@ Partial Class systematicFEMmodel3D
         n2 = 0
 
         Dim PsiStartInfo As New System.Diagnostics.ProcessStartInfo()
-        PsiStartInfo.FileName = engineDir + "FEMengine.exe"
+        PsiStartInfo.FileName = (engineDir + "FEMengine.exe").Replace("\"c, IO.Path.DirectorySeparatorChar) ' as systematicInteractor.RunAnalysis: under Mono a "\" in the path moves the engine's folder
         If onlyflow Then
             PsiStartInfo.Arguments = """" & inputfile & """ """ & resultsfolder & """ " & n1 & " " & n2 & " runOnlyFlow "
         Else
@@ -198,7 +198,7 @@ Partial Class systematicFEMmodel3D
                 PsiStartInfo.Arguments = """" & inputfile & """ """ & resultsfolder & """ " & n1 & " " & n2
             End If
         End If
-        PsiStartInfo.WorkingDirectory = outputFolder
+        PsiStartInfo.WorkingDirectory = outputFolder.TrimEnd("\"c)
         If hidePrompt Then
             PsiStartInfo.WindowStyle = ProcessWindowStyle.Hidden
         Else

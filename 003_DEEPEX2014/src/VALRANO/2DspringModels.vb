@@ -20,12 +20,12 @@ Class SystematicTunnel2Dspring
         Dim pinf As New ProcessStartInfo
 
         ' FEMengineDIR is joined to the file name directly, so it must end with a path separator.
-        pinf.FileName = FEMengineDIR & "FEMengine.exe"
+        pinf.FileName = (FEMengineDIR & "FEMengine.exe").Replace("\"c, IO.Path.DirectorySeparatorChar) ' as systematicInteractor.RunAnalysis: under Mono a "\" in the path moves the engine's folder
         ' Both paths are quoted so spaces survive; algorithm and combinealgos follow unquoted as
         ' numbers.
         pinf.Arguments = """" & ModelUrl & """ """ & PostProcessingUrl & """ " & algorithm & " " & combinealgos
 
-        pinf.WorkingDirectory = analysisUrl
+        pinf.WorkingDirectory = analysisUrl.TrimEnd("\"c)
         pinf.WindowStyle = ProcessWindowStyle.Normal
         Dim pr As Process = System.Diagnostics.Process.Start(pinf)
         ' This blocks the calling thread until the solver exits, and ExitCode can be read only

@@ -315,11 +315,11 @@ Class BackTrackOptimization
 
         Dim pinf As New ProcessStartInfo
 
-        pinf.FileName = FemengineDir & "FEMengine.exe"
+        pinf.FileName = (FemengineDir & "FEMengine.exe").Replace("\"c, IO.Path.DirectorySeparatorChar) ' as systematicInteractor.RunAnalysis: under Mono a "\" in the path moves the engine's folder
         ' The algorithm is fixed at 2 and combinealgos at 0 for every parallel run.
         pinf.Arguments = """" & modelurl & """ """ & postprocessingurl & """ " & 2 & " " & 0
 
-        pinf.WorkingDirectory = analysisurl
+        pinf.WorkingDirectory = analysisurl.TrimEnd("\"c)
         pinf.WindowStyle = ProcessWindowStyle.Normal
         Dim pr As Process = System.Diagnostics.Process.Start(pinf)
         pr.WaitForExit()
