@@ -15,8 +15,11 @@ Public Class TriangleQuadratic
     Dim Fi As DenseMatrix = DenseMatrix.Create(12, 1, 0), Fitemp As DenseMatrix = DenseMatrix.Create(12, 1, 0)
     Dim bx, by As Double
     Dim psteady(5) As Double
-    Shared ReadOnly GPxi() As Double = {1 / 6, 2 / 3, 1 / 6}
-    Shared ReadOnly GPeta() As Double = {1 / 6, 1 / 6, 2 / 3}
+    Dim Simp As StressState
+    ' the points in ConstantValues' order, which part 003 also takes for the K0 stresses it
+    ' writes per point and for the stresses it reads back: near corner 3, corner 1, corner 2
+    Shared ReadOnly GPxi() As Double = {1 / 6, 1 / 6, 2 / 3}
+    Shared ReadOnly GPeta() As Double = {2 / 3, 1 / 6, 1 / 6}
 
     Public Sub New(ByVal n1, ByVal n2, ByVal n3, ByVal n4, ByVal n5, ByVal n6, ByVal material, ByVal Kx, ByVal Ky, ByVal rho)
         nodesId = {CInt(n1), CInt(n2), CInt(n3), CInt(n4), CInt(n5), CInt(n6)}
@@ -40,7 +43,7 @@ Public Class TriangleQuadratic
             Dim N() As Double = {L1 * (2 * L1 - 1), L2 * (2 * L2 - 1), L3 * (2 * L3 - 1), 4 * L1 * L2, 4 * L2 * L3, 4 * L3 * L1}
             Dim dxi() As Double = {-(4 * L1 - 1), 4 * L2 - 1, 0, 4 * (L1 - L2), 4 * L3, -4 * L3}
             Dim deta() As Double = {-(4 * L1 - 1), 0, 4 * L3 - 1, -4 * L2, 4 * L2, 4 * (L1 - L3)}
-            Dim J11, J12, J21, J22 As Double
+            Dim J11 As Double = 0, J12 As Double = 0, J21 As Double = 0, J22 As Double = 0
             For i = 0 To 5
                 J11 += dxi(i) * x(i) : J12 += dxi(i) * y(i)
                 J21 += deta(i) * x(i) : J22 += deta(i) * y(i)
@@ -153,6 +156,17 @@ Public Class TriangleQuadratic
         Next
         Return F
     End Function
+    ''' <summary>
+    ''' Initial (K0) stresses per point, imposed on the laws in step with the stage's load fraction.
+    ''' </summary>
+    Public Overrides Sub editImposedStress(ByRef stressState As StressState)
+        Simp = stressState
+    End Sub
+    Public Overrides Sub ImposeStressState(coef As Double)
+        For g = 0 To 2
+            laws(g).imposeStressStatePlainStrain(coef * Simp.Sxx(g), coef * Simp.Syy(g), coef * Simp.Szz(g), coef * Simp.Sxy(g))
+        Next
+    End Sub
     Public Overrides Sub addPsteady(ByRef psteady As List(Of Double))
         For i = 0 To 5
             Me.psteady(i) = psteady(i)
@@ -184,7 +198,7 @@ Public Class TriangleQuadratic
             pg(g) = laws(g).SexcessPore
         Next
         ' excess pore pressure at the six nodes, from the nearest points
-        Dim pn() As Double = {pg(0), pg(1), pg(2), (pg(0) + pg(1)) / 2, (pg(1) + pg(2)) / 2, (pg(2) + pg(0)) / 2}
+        Dim pn() As Double = {pg(1), pg(2), pg(0), (pg(1) + pg(2)) / 2, (pg(2) + pg(0)) / 2, (pg(0) + pg(1)) / 2}
         For k = 0 To 5
             line &= " " & pn(k)
         Next
