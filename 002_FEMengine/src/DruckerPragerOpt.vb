@@ -974,8 +974,8 @@ Public Class DruckerPragerOpt
         Return New DruckerPragerOpt(MATid, E, v, co, ph, ps, Kw, TensionCUTOFF)
     End Function
     Public Overrides Function getStress()
-        ' Reorders the stress from storage order {xx, yy, xy, zz} to {xx, yy, zz, xy}.
-        Return {stot(0), stot(1), stot(3), stot(2)}
+        ' The storage order {xx, yy, xy, zz} is the plane-strain order the other laws return.
+        Return {stot(0), stot(1), stot(2), stot(3)}
     End Function
     Public Overrides Function getStress3D()
         ' Returns the stored array itself, so changes made by the caller change this material's
@@ -1017,13 +1017,15 @@ Public Class DruckerPragerOpt
     ''' </summary>
     Public Overrides Sub imposeStressStatePlainStrain(ByRef Sxx As Double, ByRef Syy As Double, ByRef Szz As Double, ByRef Sxy As Double)
         Dim SLab(3) As Double
-
-        SLab(0) = Sxx
-        SLab(1) = Syy
-        SLab(2) = Sxy
-        SLab(3) = Szz
-
+        ' SLab is the deviator (sjk2 and the returns below take it so); ee keeps zz in 2 and the
+        ' tensor shear in 5, as CalculationSnPlaneStrain reads them
         Dim vol As Double = (Sxx + Syy + Szz) / 3
+
+        SLab(0) = Sxx - vol
+        SLab(1) = Syy - vol
+        SLab(2) = Sxy
+        SLab(3) = Szz - vol
+
         Dim sjk2 = Math.Sqrt(Math.Pow(SLab(2), 2) + 0.5 * (Math.Pow(SLab(0), 2) + Math.Pow(SLab(1), 2) + Math.Pow(SLab(3), 2)))
         Dim sjk = sjk2
         Dim FJa As Double = sjk2 + eta * vol - ksi * co
@@ -1061,8 +1063,8 @@ Public Class DruckerPragerOpt
                     Dim sk As Double = Volstress / 3 / K
                     ee(0) = (stot(0) - Volstress) / (2 * G) + sk
                     ee(1) = (stot(1) - Volstress) / (2 * G) + sk
-                    ee(2) = stot(2) / (2 * G)
-                    ee(3) = (stot(3) - Volstress) / (2 * G) + sk
+                    ee(5) = stot(2) / (2 * G)
+                    ee(2) = (stot(3) - Volstress) / (2 * G) + sk
                     Exit Sub
                 Else
                     RetrunSurface = 5
@@ -1094,8 +1096,8 @@ Public Class DruckerPragerOpt
                 Dim sk As Double = Volstress / 3 / K
                 ee(0) = (stot(0) - Volstress) / (2 * G) + sk
                 ee(1) = (stot(1) - Volstress) / (2 * G) + sk
-                ee(2) = stot(2) / (2 * G)
-                ee(3) = (stot(3) - Volstress) / (2 * G) + sk
+                ee(5) = stot(2) / (2 * G)
+                ee(2) = (stot(3) - Volstress) / (2 * G) + sk
 
                 IsYielded = False
             End If
@@ -1122,8 +1124,8 @@ Public Class DruckerPragerOpt
                 Dim sk As Double = Volstress / 3 / K
                 ee(0) = (stot(0) - Volstress) / (2 * G) + sk
                 ee(1) = (stot(1) - Volstress) / (2 * G) + sk
-                ee(2) = stot(2) / (2 * G)
-                ee(3) = (stot(3) - Volstress) / (2 * G) + sk
+                ee(5) = stot(2) / (2 * G)
+                ee(2) = (stot(3) - Volstress) / (2 * G) + sk
             Else
                 RetrunSurface = 2
                 Dim zeta As Double = ksi / eta
@@ -1138,8 +1140,8 @@ Public Class DruckerPragerOpt
                 Dim sk As Double = Volstress / 3 / K
                 ee(0) = (stot(0) - Volstress) / (2 * G) + sk
                 ee(1) = (stot(1) - Volstress) / (2 * G) + sk
-                ee(2) = stot(2) / (2 * G)
-                ee(3) = (stot(3) - Volstress) / (2 * G) + sk
+                ee(5) = stot(2) / (2 * G)
+                ee(2) = (stot(3) - Volstress) / (2 * G) + sk
             End If
 
             If TensionCUTOFF = True And sjk + etat * vol - ksi * ct > tol Then
@@ -1176,8 +1178,8 @@ Public Class DruckerPragerOpt
                         Dim sk As Double = Volstress / 3 / K
                         ee(0) = (stot(0) - Volstress) / (2 * G) + sk
                         ee(1) = (stot(1) - Volstress) / (2 * G) + sk
-                        ee(2) = stot(2) / (2 * G)
-                        ee(3) = (stot(3) - Volstress) / (2 * G) + sk
+                        ee(5) = stot(2) / (2 * G)
+                        ee(2) = (stot(3) - Volstress) / (2 * G) + sk
                         Exit Sub
                     Else
                         RetrunSurface = 4
