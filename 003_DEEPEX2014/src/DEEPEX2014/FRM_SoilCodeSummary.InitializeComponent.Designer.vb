@@ -1,5 +1,7 @@
 ' Generated from the declarations of the designer parts (Friend WithEvents X As T): each control is created,
 ' named, captioned from its name and placed in the container declared before it. Handles clauses wire the events.
+' The grids get the columns that the form's code fills and reads by index, in that order (DGR: 0-50 and the
+' edit button 51, rows added by the code only).
 Namespace DEEPEX2014
 Partial Class FRM_SoilCodeSummary
 
@@ -16,6 +18,18 @@ Partial Class FRM_SoilCodeSummary
     End Sub
 
     Private Sub InitializeComponentPart1()
+        Me.COL_UseComb1 = New System.Windows.Forms.DataGridViewCheckBoxColumn() With {.Name = "COL_UseComb1"}
+        Me.COL_UseList = New System.Windows.Forms.DataGridViewComboBoxColumn() With {.Name = "COL_UseList"}
+        Me.Col1B = New System.Windows.Forms.DataGridViewTextBoxColumn() With {.Name = "Col1B"}
+        Me.Col1C = New System.Windows.Forms.DataGridViewTextBoxColumn() With {.Name = "Col1C"}
+        Me.COL_SLS = New System.Windows.Forms.DataGridViewCheckBoxColumn() With {.Name = "COL_SLS"}
+        Me.Col2 = New System.Windows.Forms.DataGridViewTextBoxColumn() With {.Name = "Col2"}
+        Me.Col3 = New System.Windows.Forms.DataGridViewTextBoxColumn() With {.Name = "Col3"}
+        Me.Col4 = New System.Windows.Forms.DataGridViewTextBoxColumn() With {.Name = "Col4"}
+        Me.Col9 = New System.Windows.Forms.DataGridViewTextBoxColumn() With {.Name = "Col9"}
+        Me.Col6 = New System.Windows.Forms.DataGridViewTextBoxColumn() With {.Name = "Col6"}
+        Me.Col7 = New System.Windows.Forms.DataGridViewTextBoxColumn() With {.Name = "Col7"}
+        Me.Col8 = New System.Windows.Forms.DataGridViewTextBoxColumn() With {.Name = "Col8"}
         Me.Col10 = New System.Windows.Forms.DataGridViewTextBoxColumn() With {.Name = "Col10"}
         Me.Col11 = New System.Windows.Forms.DataGridViewTextBoxColumn() With {.Name = "Col11"}
         Me.Col12 = New System.Windows.Forms.DataGridViewTextBoxColumn() With {.Name = "Col12"}
@@ -83,7 +97,7 @@ Partial Class FRM_SoilCodeSummary
         Me.Panel5 = New System.Windows.Forms.Panel() With {.Name = "Panel5", .Location = New System.Drawing.Point(3, 55)}
         Me.FormFrameSkinner1 = New Elegant.Ui.FormFrameSkinner() With {.Form = Me}
         Me.TabPage2 = New System.Windows.Forms.TabPage() With {.Name = "TabPage2", .Text = "TabPage2"}
-        Me.DGR = New System.Windows.Forms.DataGridView() With {.Name = "DGR", .Location = New System.Drawing.Point(3, 3)}
+        Me.DGR = New System.Windows.Forms.DataGridView() With {.Name = "DGR", .Location = New System.Drawing.Point(3, 3), .AllowUserToAddRows = False}
         Me.Panel6 = New System.Windows.Forms.Panel() With {.Name = "Panel6", .Location = New System.Drawing.Point(3, 29)}
         Me.Panel7 = New System.Windows.Forms.Panel() With {.Name = "Panel7", .Location = New System.Drawing.Point(3, 3)}
         Me.BTN_SaveDatabase = New Elegant.Ui.Button() With {.Name = "BTN_SaveDatabase", .Text = "SaveDatabase", .Location = New System.Drawing.Point(3, 3)}
@@ -106,6 +120,10 @@ Partial Class FRM_SoilCodeSummary
         Me.Button1 = New Elegant.Ui.Button() With {.Name = "Button1", .Text = "Button1", .Location = New System.Drawing.Point(3, 3)}
         Me.LAB_DECRIBE = New System.Windows.Forms.Label() With {.Name = "LAB_DECRIBE", .Text = "DECRIBE", .Location = New System.Drawing.Point(3, 29)}
         Me.DGV_DSuserNew = New System.Windows.Forms.DataGridView() With {.Name = "DGV_DSuserNew", .Location = New System.Drawing.Point(3, 55)}
+        Me.DGV1.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.COL_DS, Me.COL_Stages, Me.COL_DA, Me.COL_DAcase})
+        Me.DGV_Case.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.COL_Factor})
+        Me.DGR.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.Col1B, Me.Col1C, Me.COL_SLS, Me.Col2, Me.Col3, Me.Col4, Me.Col9, Me.Col6, Me.Col7, Me.Col8, Me.Col10, Me.Col11, Me.Col12, Me.Col13, Me.COL_FSearthRes, Me.COL_FdriveEarth, Me.COL_WatDR, Me.COL_WatRES, Me.COL_FHYD, Me.COL_FHYD_dSTAB, Me.COL_MultInParatie, Me.COL_UseWallFS, Me.CBX_Qskin, Me.COL_FS_Qskin, Me.COL_Qnails, Me.COL_PL, Me.COL_NailsFR, Me.COL_Cnails, Me.COL_SuNail, Me.COL_UseFS_STR_Nails, Me.COL_FS_STR_NAILS, Me.COL_DivideRatEnd, Me.COL_UseFS_Str_SNFacing, Me.COL_FS_SNFacing, Me.COL_FS_SNFacingPermanent, Me.COL_Use_SR_FS, Me.COL_FS_steelstrips_static, Me.COL_FS_steelstrips_eq, Me.COL_FS_steelgrids_static, Me.COL_FS_steelgrids_eq, Me.COL_FS_geosynthetic_static, Me.COL_FS_geosynthetic_eq, Me.COL_DoNotUseNetWater, Me.COL_FS_Bearing, Me.COL_FS_Sliding, Me.COL_F_VAR_FAR, Me.COL_F_PERM_FAV, Me.COL_Use_FS_SoilR_GEO, Me.COL_FS_SoilR_GEO, Me.COL_FS_SoilR_GEO_EQ, Me.COL_FS_BEAR_MSE, Me.COL_CASE_EDIT})
+        Me.DGV_DSuserNew.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.COL_UseComb1, Me.COL_UseList})
         Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.GroupBox1})
         Me.GroupBox1.Controls.AddRange(New System.Windows.Forms.Control() {Me.GroupBox2})
         Me.GroupBox2.Controls.AddRange(New System.Windows.Forms.Control() {Me.DGV1, Me.DGV_Case, Me.Panel1})
