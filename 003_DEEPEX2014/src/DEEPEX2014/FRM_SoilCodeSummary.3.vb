@@ -170,7 +170,7 @@ Partial Public Class FRM_SoilCodeSummary
         DT.Item(0, i).Value = CB.Name
         DT.Item(1, i).Value = CB.S(CaseIndex1).Name
 
-        DT.Item(2, i).Value = CB.S(CaseIndex1).IsService                                'True --> service
+        DT.Item(2, i).Value = If(CB.S(CaseIndex1).IsService, 1, 0)                                'True --> service
         DT.Item(3, i).Value = CB.S(CaseIndex1).F_Fr                                     'FrAdd
         DT.Item(4, i).Value = CB.S(CaseIndex1).F_C                                      'CAdd
         DT.Item(5, i).Value = CB.S(CaseIndex1).F_Su                                     'Su Clay Fact
@@ -191,8 +191,8 @@ Partial Public Class FRM_SoilCodeSummary
         DT.Item(18, i).Value = CB.S(CaseIndex1).F_HYDgSTAB                               'F() 'Mult coefficient to weigth of the weight in achieveing HYDRAULIC stability
         DT.Item(19, i).Value = CB.S(CaseIndex1).F_HYDgDST                                'Mult coefficient to weigth of seepage in achieveing HYDRAULIC stability
 
-        DT.Item(20, i).Value = CB.S(CaseIndex1).UseGlobalMultiplierInParatie         'Boolean
-        DT.Item(21, i).Value = CB.S(CaseIndex1).UseWallFS                            'Load ' Boolean
+        DT.Item(20, i).Value = If(CB.S(CaseIndex1).UseGlobalMultiplierInParatie, 1, 0)         'Boolean
+        DT.Item(21, i).Value = If(CB.S(CaseIndex1).UseWallFS, 1, 0)                            'Load ' Boolean
 
         ' Column 22 is inverted: it holds 1 when AllowFSgeoUSER is False and 0 when it is True.
         If CB.S(CaseIndex1).AllowFSgeoUSER = False Then

@@ -464,6 +464,9 @@ Partial Public Class FRM_SoilCodeSummary
                     DGR.Rows.Add()
                     ' The row just added is taken to be the last row of the grid.
                     IC = DGR.Rows.Count - 1
+                    ' The file holds columns 0 to 41: the later ones start from the first standard code's, so that
+                    ' the codes rebuilt from the grid (GetUserMultipleCodesOnly) read every row.
+                    UpdateROWfromCB(IC, DGR, SoilCodes(0), 0)
                     ' Grid columns 0 to 41 follow the field order of the file. A save or export
                     ' that writes the file must keep the same order.
                     DGR(0, IC).Value = RowIndex
