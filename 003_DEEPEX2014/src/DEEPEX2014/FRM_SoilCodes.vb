@@ -545,11 +545,11 @@ Public Class FRM_SoilCodes
                     Idx = Idx + Value1.Length + 1
                     m = IdxData.IndexOf(vbTab, Idx)
                     Value1 = IdxData.Substring(Idx, m - Idx)
-                    gSTAB = CDbl(Value1)
+                    gDSTAB = CDbl(Value1)
                     Idx = Idx + Value1.Length + 1
                     m = IdxData.IndexOf(vbTab, Idx)
                     Value1 = IdxData.Substring(Idx, m - Idx)
-                    gDSTAB = CDbl(Value1)
+                    gSTAB = CDbl(Value1)
                     Idx = Idx + Value1.Length + 1
                     m = IdxData.IndexOf(vbTab, Idx)
                     Value1 = IdxData.Substring(Idx, m - Idx)
