@@ -11,6 +11,8 @@ Public Class FormHandlersTests
     Private Const BF As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.Static
     Private Shared ReadOnly App As Assembly = GetType(DeepMainElegant).Assembly
     Private Shared ProjectMade As Boolean
+    ''' <summary>Texts of the message boxes shown while a form of a test was open.</summary>
+    Friend Shared ReadOnly Boxes As New List(Of String)
 
     ''' <summary>What the program's start does before a form opens: folders, units, codes, a new project.</summary>
     Public Sub New()
@@ -39,12 +41,15 @@ Public Class FormHandlersTests
         ProjectMade = True
     End Sub
 
-    ''' <summary>Message boxes about data files the test layout lacks (cost and section databases) are closed.</summary>
+    ''' <summary>Closes the message boxes a form shows, keeping their texts in Boxes.</summary>
     Private Shared Function CloseMessageBoxes() As Timer
         Dim tm As New Timer With {.Interval = 200}
         AddHandler tm.Tick, Sub()
                                 For Each f In Application.OpenForms.Cast(Of Form).ToList
-                                    If f.GetType.Assembly IsNot App AndAlso f.Visible Then f.Close()
+                                    If f.GetType.Assembly IsNot App AndAlso f.Visible Then
+                                        Boxes.Add(f.Text & ": " & String.Join(" ", f.Controls.Cast(Of Control).Select(Function(c) c.Text)))
+                                        f.Close()
+                                    End If
                                 Next
                             End Sub
         tm.Start()
@@ -52,7 +57,7 @@ Public Class FormHandlersTests
     End Function
 
     ''' <summary>Builds a form as its caller does; act runs on it once its dialog shows, then it is cancelled.</summary>
-    Private Shared Sub OpenDialog(typeName As String, act As Action(Of Object), ParamArray args As Object())
+    Friend Shared Sub OpenDialog(typeName As String, act As Action(Of Object), ParamArray args As Object())
         Dim T = App.GetType("DEEPEX2014." & typeName)
         Dim failure As Exception = Nothing
         Dim tm As New Timer With {.Interval = 100}
@@ -68,20 +73,17 @@ Public Class FormHandlersTests
                                 f.DialogResult = DialogResult.Cancel
                                 f.Hide()
                             End Sub
+        Boxes.Clear()
         Dim closer = CloseMessageBoxes()
         tm.Start()
-        Dim made = Activator.CreateInstance(T, BF, Nothing, args, Nothing)
+        Activator.CreateInstance(T, BF, Nothing, args, Nothing)
         tm.Dispose()
         closer.Dispose()
-        If TypeOf made Is Form AndAlso failure Is Nothing AndAlso tm.Enabled Then
-            ' a form whose caller shows it
-            tm.Dispose()
-        End If
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
     End Sub
 
     ''' <summary>A member of a form: a control, a menu item or the data it edits.</summary>
-    Private Shared Function M(o As Object, name As String) As Object
+    Friend Shared Function M(o As Object, name As String) As Object
         Dim t As Type = o.GetType
         While t IsNot Nothing
             Dim p = t.GetProperty(name, BF Or BindingFlags.DeclaredOnly)

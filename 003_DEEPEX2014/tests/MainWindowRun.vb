@@ -66,7 +66,7 @@ Module MainWindowRun
         Next
     End Sub
 
-    Private Iterator Function Descendants(C As Control) As IEnumerable(Of Control)
+    Friend Iterator Function Descendants(C As Control) As IEnumerable(Of Control)
         For Each Child As Control In C.Controls
             Yield Child
             For Each D In Descendants(Child)

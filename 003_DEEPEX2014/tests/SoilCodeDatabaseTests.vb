@@ -22,7 +22,7 @@ Public Class SoilCodeDatabaseTests
         Dim answer As New Timer With {.Interval = 100}
         AddHandler answer.Tick, Sub()
                                     For Each F In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible AndAlso x.GetType.Name = "MessageBoxForm").ToList
-                                        Descendants(F).OfType(Of Button).First(Function(b) {"OK", "Yes"}.Contains(b.Text.Replace("&", ""))).PerformClick()
+                                        MainWindowRun.Descendants(F).OfType(Of Button).First(Function(b) {"OK", "Yes"}.Contains(b.Text.Replace("&", ""))).PerformClick()
                                     Next
                                 End Sub
         answer.Start()
@@ -63,13 +63,4 @@ Public Class SoilCodeDatabaseTests
             Assert.Equal(EC7(k).UseGlobalMultiplierInParatie, S.UseGlobalMultiplierInParatie)
         Next
     End Sub
-
-    Private Iterator Function Descendants(C As Control) As IEnumerable(Of Control)
-        For Each Child As Control In C.Controls
-            Yield Child
-            For Each D In Descendants(Child)
-                Yield D
-            Next
-        Next
-    End Function
 End Class
