@@ -29,11 +29,13 @@ done
 for t in "${STRICT_TESTS[@]}"; do
   echo "== build and test: $t"
   log=$(mktemp)
-  # Mono's test host now and then crashes on its first start; a run with no summary is tried once more
+  # Mono's test host now and then crashes on its first start; a run with no summary, or one stopped
+  # because a test hung for ten minutes (the log names it), is tried once more
   for attempt in 1 2; do
-    xvfb-run -a dotnet test "$t" -nologo 2>&1 | tee "$log"
+    xvfb-run -a dotnet test "$t" -nologo --blame-hang-timeout 10m --blame-hang-dump-type none 2>&1 | tee "$log"
     rc=${PIPESTATUS[0]}
     line=$(grep -E '^(Passed|Failed)!' "$log" | tail -n 1)
+    grep -q 'Test Run Aborted' "$log" && line=""
     [ -n "$line" ] && break
   done
   p=$(sed -nE 's/.*Passed: *([0-9]+).*/\1/p' <<<"$line"); f=$(sed -nE 's/.*Failed: *([0-9]+).*/\1/p' <<<"$line")

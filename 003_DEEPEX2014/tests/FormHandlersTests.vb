@@ -10,17 +10,19 @@ Imports DEEPEX2014
 Public Class FormHandlersTests
     Private Const BF As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.Static
     Private Shared ReadOnly App As Assembly = GetType(DeepMainElegant).Assembly
-    Private Shared ProjectMade As Boolean
+    ''' <summary>The project the set-up made; a test class run before may have put one of its own in its place.</summary>
+    Private Shared Made As MOD_3D_Project.Project3D_Deep
     ''' <summary>Texts of the message boxes shown while a form of a test was open.</summary>
     Friend Shared ReadOnly Boxes As New List(Of String)
 
     ''' <summary>What the program's start does before a form opens: folders, units, codes, a new project.</summary>
     Public Sub New()
-        If ProjectMade Then Return
+        If MOD_3D_Project.Project3D Is Made Then Return
         ModMain.VersionRelease = False
         Dim main = Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(DeepMainElegant))
         Dim Call1 = Sub(n As String, args0 As Object()) GetType(DeepMainElegant).GetMethod(n, BF).Invoke(main, args0)
-        Call1("SetParentAndOtherDirectories", {})
+        ' once only: a second call would put the folder before the solver's folder again
+        If Made Is Nothing Then Call1("SetParentAndOtherDirectories", {})
         ' the folder above bin, as the start takes it (the runner shadow-copies the assembly)
         Dim dir = IO.Path.GetDirectoryName(New Uri(GetType(FormHandlersTests).Assembly.CodeBase).LocalPath)
         ModMain.ParentDirectory = dir.Substring(0, dir.Length - 3) & "\"
@@ -38,7 +40,7 @@ Public Class FormHandlersTests
         Call1("CreateNewProject", a)
         closer.Dispose()
         P.DesignSections = a(0)
-        ProjectMade = True
+        Made = MOD_3D_Project.Project3D
     End Sub
 
     ''' <summary>Closes the message boxes a form shows, keeping their texts in Boxes.</summary>
@@ -76,9 +78,12 @@ Public Class FormHandlersTests
         Boxes.Clear()
         Dim closer = CloseMessageBoxes()
         tm.Start()
-        Activator.CreateInstance(T, BF, Nothing, args, Nothing)
-        tm.Dispose()
-        closer.Dispose()
+        Try
+            Activator.CreateInstance(T, BF, Nothing, args, Nothing)
+        Finally
+            tm.Dispose()
+            closer.Dispose()
+        End Try
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
     End Sub
 
