@@ -10,19 +10,21 @@ Imports DEEPEX2014
 Public Class FormHandlersTests
     Private Const BF As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.Static
     Private Shared ReadOnly App As Assembly = GetType(DeepMainElegant).Assembly
-    ''' <summary>The project the set-up made; a test class run before may have put one of its own in its place.</summary>
-    Private Shared Made As MOD_3D_Project.Project3D_Deep
+    Private Shared FoldersSet As Boolean
     ''' <summary>Texts of the message boxes shown while a form of a test was open.</summary>
     Friend Shared ReadOnly Boxes As New List(Of String)
 
-    ''' <summary>What the program's start does before a form opens: folders, units, codes, a new project.</summary>
+    ''' <summary>
+    ''' What the program's start does before a form opens: folders, units, codes, a new project; made for
+    ''' each test, as the other test classes (run in any order) change the program's state.
+    ''' </summary>
     Public Sub New()
-        If MOD_3D_Project.Project3D Is Made Then Return
         ModMain.VersionRelease = False
         Dim main = Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(DeepMainElegant))
         Dim Call1 = Sub(n As String, args0 As Object()) GetType(DeepMainElegant).GetMethod(n, BF).Invoke(main, args0)
         ' once only: a second call would put the folder before the solver's folder again
-        If Made Is Nothing Then Call1("SetParentAndOtherDirectories", {})
+        If Not FoldersSet Then Call1("SetParentAndOtherDirectories", {})
+        FoldersSet = True
         ' the folder above bin, as the start takes it (the runner shadow-copies the assembly)
         Dim dir = IO.Path.GetDirectoryName(New Uri(GetType(FormHandlersTests).Assembly.CodeBase).LocalPath)
         ModMain.ParentDirectory = dir.Substring(0, dir.Length - 3) & "\"
@@ -40,7 +42,6 @@ Public Class FormHandlersTests
         Call1("CreateNewProject", a)
         closer.Dispose()
         P.DesignSections = a(0)
-        Made = MOD_3D_Project.Project3D
     End Sub
 
     ''' <summary>Closes the message boxes a form shows, keeping their texts in Boxes.</summary>
@@ -153,6 +154,9 @@ Public Class FormHandlersTests
 
     <Fact>
     Public Sub SoilRockValuesAndEstimatesLandInTheSelectedSoil()
+        Boxes.Clear()
+        ' under Mono, closing the form validates each of its boxes
+        Dim closer = CloseMessageBoxes()
         Dim f As New SoilData(0, 1, False)
         f.Show()
         Try
@@ -171,9 +175,11 @@ Public Class FormHandlersTests
             Assert.Equal(0.02, CDbl(S.e50))
             M(f, "CBX_KnownSoil").SelectedIndex = 3
             Assert.Equal(3, CInt(S.KnownSoilType))
+            Assert.Empty(Boxes)
         Finally
             f.Close()
             f.Dispose()
+            closer.Dispose()
         End Try
     End Sub
 

@@ -33,6 +33,10 @@ Module MainWindowRun
             ElseIf TypeOf F Is FRM_GetStartedDeepEX Then
                 F.Close()
                 Return
+            ElseIf TypeOf F Is SplashScreenQuayWalls OrElse TypeOf F Is SplashScreen2 Then
+                ' on a slow machine the first tick comes while the start shows its splash screen,
+                ' which it closes itself
+                Return
             ElseIf Not TypeOf F Is DeepMainElegant Then
                 Console.WriteLine("DIALOG {0} {1}: {2}", F.GetType().Name, F.Text,
                                   String.Join(" | ", Descendants(F).Select(Function(c) c.Text).Where(Function(t) t <> "")))
