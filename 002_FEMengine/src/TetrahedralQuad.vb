@@ -15,6 +15,7 @@ Public Class TetrahedralQuad
     Dim bf(2) As Double
     Dim psteady(9) As Double
     Dim edgeA(9), edgeB(9) As Integer
+    Dim Simp As StressState3D
 
     Public Sub New(ByVal eleid As Object, ByVal N1 As node2d, ByVal N2 As node2d, ByVal N3 As node2d, ByVal N4 As node2d, ByVal N5 As node2d, ByVal N6 As node2d, ByVal N7 As node2d, ByVal N8 As node2d, ByVal N9 As node2d, ByVal N10 As node2d, ByVal material As Object, ByVal Kx As Object, ByVal Ky As Object, ByVal Kz As Object, ByVal rho As Object)
         id = eleid
@@ -45,7 +46,9 @@ Public Class TetrahedralQuad
             Next
         Next
         Dim ga As Double = 0.5854101966249685, gb As Double = 0.1381966011250105
-        Dim P(,) As Double = {{gb, gb, gb}, {ga, gb, gb}, {gb, ga, gb}, {gb, gb, ga}}
+        ' the points in part 003's order (FEquadTetrahedral3D.getXYZgp: near corners 2, 3, 4, then 1),
+        ' which writes the K0 stresses and reads the stresses back by point
+        Dim P(,) As Double = {{ga, gb, gb}, {gb, ga, gb}, {gb, gb, ga}, {gb, gb, gb}}
         For g = 0 To 3
             Dim L() As Double = {1 - P(g, 0) - P(g, 1) - P(g, 2), P(g, 0), P(g, 1), P(g, 2)}
             ' dL/d(xi, eta, zeta)
@@ -187,6 +190,17 @@ Public Class TetrahedralQuad
         Next
         Return F
     End Function
+    ''' <summary>
+    ''' Initial (K0) stresses per point, imposed on the laws in step with the stage's load fraction.
+    ''' </summary>
+    Public Overrides Sub editImposedStress3D(ByRef stressState As StressState3D)
+        Simp = stressState
+    End Sub
+    Public Overrides Sub ImposeStressState(coef As Double)
+        For g = 0 To 3
+            laws(g).imposeStressState3D({coef * Simp.Sxx(g), coef * Simp.Syy(g), coef * Simp.Szz(g), coef * Simp.Sxy(g), coef * Simp.Syz(g), coef * Simp.Sxz(g)})
+        Next
+    End Sub
     Public Overrides Sub addPsteady(ByRef psteady As List(Of Double))
         For i = 0 To 9
             Me.psteady(i) = psteady(i)
