@@ -45,7 +45,7 @@ Public Class FormHandlersTests
     End Sub
 
     ''' <summary>Closes the message boxes a form shows, keeping their texts in Boxes.</summary>
-    Private Shared Function CloseMessageBoxes() As Timer
+    Friend Shared Function CloseMessageBoxes() As Timer
         Dim tm As New Timer With {.Interval = 200}
         AddHandler tm.Tick, Sub()
                                 For Each f In Application.OpenForms.Cast(Of Form).ToList

@@ -51,18 +51,6 @@ Public Class FormsTests
         dlg.Dispose()
     End Sub
 
-    ''' <summary>Closes the message boxes the code under test shows (a refusal, a notice).</summary>
-    Private Shared Function CloseMessageBoxes() As Timer
-        Dim tm As New Timer With {.Interval = 100}
-        AddHandler tm.Tick, Sub()
-                                For Each f In Application.OpenForms.Cast(Of Form).ToList
-                                    If f.Modal AndAlso f.GetType.FullName.Contains("MessageBox") Then f.DialogResult = DialogResult.Cancel
-                                Next
-                            End Sub
-        tm.Start()
-        Return tm
-    End Function
-
     <Fact>
     Public Sub NodesGridEditsTheNodesHandedIn()
         ' FRM_Wizard_Quay: New FRM_Nodes(UserNodes) edits the wizard's points in place
@@ -183,7 +171,7 @@ Public Class FormsTests
         F.Dispose()
 
         ' what is typed goes to the licence library, which is not here: the code is refused
-        Dim mb = CloseMessageBoxes()
+        Dim mb = FormHandlersTests.CloseMessageBoxes()
         For Each D As Form In {New FormInputActCode, CType(New FormAuthRequest, Form)}
             D.Show()
             Ctl(Of TextBox)(D, "TXT_Code").Text = "1234-5678"
