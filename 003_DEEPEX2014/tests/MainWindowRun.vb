@@ -54,6 +54,9 @@ Module MainWindowRun
                           Ribbon.TabPages.Count, All.OfType(Of Elegant.Ui.RibbonGroup)().Count(),
                           All.OfType(Of ButtonBase)().Count(), Tree.Created And Tree.Visible,
                           CType(Tree, TreeView).GetNodeCount(True), Drawing.Created And Drawing.Visible)
+        Dim Ids = IdsTheSourcesRead()
+        Console.WriteLine("STRINGS language={0} ids={1} missing={2}", ModMain.CurrentLanguage.name, Ids.Count,
+                          String.Join(",", Ids.Where(Function(Id) Reports.lstr(Id).Trim() = "")))
         AddHandler W.FormClosed, Sub() Console.WriteLine("MAINWINDOW closed")
         ' Closing asks whether to save the project, in a message box that runs inside this tick: the
         ' answer is posted to the window's thread.
@@ -69,6 +72,25 @@ Module MainWindowRun
             Descendants(F).OfType(Of Button)().First(Function(B) B.Text.Replace("&", "") = "No").PerformClick()
         Next
     End Sub
+
+    ''' <summary>
+    ''' The ids that part 003's sources read with Reports.lstr as literals (lstr(5000), lstr("Str314")), taken
+    ''' from the sources beside the test project; the monitoring part's SiteMasterLangFile.lstr reads a file
+    ''' of its own.
+    ''' </summary>
+    Private Function IdsTheSourcesRead() As SortedSet(Of Integer)
+        Dim Src = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "src"))
+        Dim Read As New Text.RegularExpressions.Regex("(?<!SiteMasterLangFile\.)\blstr\(\s*(?:""Str)?(\d+)""?\s*\)")
+        Dim Ids As New SortedSet(Of Integer)
+        For Each F In IO.Directory.GetFiles(Src, "*.vb", IO.SearchOption.AllDirectories)
+            For Each L In IO.File.ReadLines(F).Where(Function(Line) Not Line.TrimStart().StartsWith("'"))
+                For Each M As Text.RegularExpressions.Match In Read.Matches(L)
+                    Ids.Add(CInt(M.Groups(1).Value))
+                Next
+            Next
+        Next
+        Return Ids
+    End Function
 
     Friend Iterator Function Descendants(C As Control) As IEnumerable(Of Control)
         For Each Child As Control In C.Controls

@@ -27,6 +27,11 @@ Public Class MainWindowTests
             Assert.Equal("True", V("tree"))
             Assert.True(CInt(V("treenodes")) > 0, Line)
             Assert.Equal("True", V("drawing"))
+            ' the texts the code reads with lstr, from the strings file of a first start's language
+            Dim Strings = Output.Result.Split({vbLf}, StringSplitOptions.None).First(Function(L) L.StartsWith("STRINGS")).Trim()
+            Assert.True(CInt(Strings.Split(" "c)(2).Split("="c)(1)) > 800, Strings)
+            Assert.EndsWith("missing=", Strings)
+            Assert.StartsWith("STRINGS language=English ", Strings)
             Assert.Contains("MAINWINDOW closed", Output.Result)
             Assert.Equal(0, P.ExitCode)
         End Using

@@ -10,12 +10,13 @@ namespace DeepExCloud
         public CloudCipher aes = new CloudCipher();
 
         /// <summary>
-        /// Always the refusal: status, time stamp, order date, product code, modules, network flag,
-        /// days left and chat data, all empty but the status.
+        /// Always the refusal: status, time stamp, then the message a refused sign-in shows (where a
+        /// granted one has its order date), product code, modules, network flag, days left and chat
+        /// data, all empty but the status and the message.
         /// </summary>
         public string Connect(string userName, string password, string activationCode, string productCode)
         {
-            return aes.EncryptToString("REFUSED|||||0|0|");
+            return aes.EncryptToString("REFUSED||No licence was granted: the licence server can't be reached from this installation.|||0|0|");
         }
 
         public string Disconnect(string userName, string password, string activationCode)
