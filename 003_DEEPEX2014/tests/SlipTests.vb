@@ -111,4 +111,15 @@ Public Class SlipTests
         Assert.Equal(10.0, Math.Abs(o.Mxx(0)), 6)
         Assert.Equal(10.0, Math.Abs(o.Mxx(1)), 6)
     End Sub
+
+    <Fact>
+    Public Sub SainflouSetUpFallsWithWaterDepth()
+        ' Sainflou, Hinc = 4.4 (2.2 x Hs 2), L = 40, d = 12: ho = (pi Hinc^2 / L) coth(2 pi d / L)
+        ' = 1.592, and the low-wave pressure pg (Hinc - ho) = 10 x 2.808 = 28.08 is positive.
+        Dim W As New MOD_WavePressures.WaveAnalysisSettings
+        Dim ho = W.Return_ho(1, 4.4, 12.0, 2.0, 40.0, Nothing, 12.0, Nothing)
+        Assert.Equal(Math.PI * 4.4 ^ 2 / 40 / Math.Tanh(2 * Math.PI * 12 / 40), ho, 9)
+        Assert.Equal(1.592, ho, 3)
+        Assert.Equal(28.08, W.SainFlou_p3(10.0, ho, 4.4, 2, Nothing, Nothing, "o"), 2)
+    End Sub
 End Class

@@ -501,7 +501,7 @@ Partial Public Class FRM_Wizard
             DS.Staging(0).S(MyStages).EQ_ax = 0.1
             p3.DesignSections(nDesignSection).Staging(0).S(MyStages).EQ_Use = True
             p3.DesignSections(nDesignSection).Staging(0).S(MyStages).EQ_ax = 0.1
-            Dim SeismicParameterForm = New FRM_SeismicNew(DS.ProjectInfo.UnitSystem, False, True, nDesignSection)
+            Dim SeismicParameterForm = New FRM_SeismicNew(MyStages, False, True, nDesignSection)
         End If
         ' Seismic stays off for stage 2 whatever answer was given above.
         DS.Staging(0).S(2).EQ_Use = False

@@ -11,9 +11,8 @@ Partial Module MOD_WavePressures
 #Region "ho method dependent"
         ''' <summary>
         ''' Method codes here differ from those in Return_po and Return_hp. 1 is full Sainflou, 2 to
-        ''' 4 give half of that, 5 is Miche, and any other value uses the coth form. Example with
-        ''' Hinc = 2, Lwave = 50, d_water = 10: cosh(1.257) ≈ 1.899, so ho ≈ 0.477 for 1 and 0.239
-        ''' for 2 to 4.
+        ''' 4 give half of that, 5 is Miche, and any other value uses the coth form on d_water_front.
+        ''' Example with Hinc = 4.4, Lwave = 40, d_water = 12: coth(1.885) ≈ 1.047, so ho ≈ 1.592 for 1.
         ''' </summary>
         Public Function Return_ho(ByRef Method As Integer, ByRef Hinc As Double, ByRef d_water As Double, ByRef Hwave As Double, ByRef Lwave As Double, ByRef myxml As MyXML_Result, ByRef d_water_front As Double, ByRef MyI As ProjectInformation) As Double
 
@@ -24,22 +23,22 @@ Partial Module MOD_WavePressures
 
                 Case Is = 1
                     'Sainflou
-                    ho = Math.PI * (Hinc ^ 2) / Lwave * Math.Cosh(2 * Math.PI * d_water / Lwave)
+                    ho = Math.PI * (Hinc ^ 2) / Lwave * coth(2 * Math.PI * d_water / Lwave)
                     ' Rounding applies only to the report text; the returned ho is unrounded.
                     If Not myxml Is Nothing Then
                         With myxml
-                            .Add_ThreeParameterMerge("h", "o", "(" & GREEK_PI & " H", "inc", "2", "/", "", "L", "wave", "", ") cosh(", "2" & GREEK_PI & "dwater/L", "wave", "", ")", Math.Round(ho, 3), MyI.UnitL & " per Sainflou")
+                            .Add_ThreeParameterMerge("h", "o", "(" & GREEK_PI & " H", "inc", "2", "/", "", "L", "wave", "", ") coth(", "2" & GREEK_PI & "dwater/L", "wave", "", ")", Math.Round(ho, 3), MyI.UnitL & " per Sainflou")
                         End With
                     End If
 
                 Case 2, 3, 4
                     'LK,Cem or simple Sainflou
-                    ho = 0.5 * (Math.PI * (Hinc ^ 2) / Lwave) * Math.Cosh(2 * Math.PI * d_water / Lwave)
+                    ho = 0.5 * (Math.PI * (Hinc ^ 2) / Lwave) * coth(2 * Math.PI * d_water / Lwave)
 
                     If Not myxml Is Nothing Then
                         With myxml
                             .Add_SimpleText("Leidraad-Kustwerken 2023, CEM 2002, and Sainflou Simplified methods:")
-                            .Add_ThreeParameterMerge("h", "o", "0.5 (" & GREEK_PI & " H", "inc", "2", "/", "", "L", "wave", "", ") cosh(", "2" & GREEK_PI & "dwater/L", "wave", "", ")", Math.Round(ho, 3), MyI.UnitL)
+                            .Add_ThreeParameterMerge("h", "o", "0.5 (" & GREEK_PI & " H", "inc", "2", "/", "", "L", "wave", "", ") coth(", "2" & GREEK_PI & "dwater/L", "wave", "", ")", Math.Round(ho, 3), MyI.UnitL)
                         End With
                     End If
 
