@@ -545,7 +545,7 @@ Module MOD_SlurryTrench
             Dim Pub As Double, Puby As Double, Pubx As Double, Pf As Double
             Dim Tc As Double, Tq As Double, Tp As Double, Cf As Double
             Dim IntegrateSoilDriving As Double, Ptotal As Double, ynn As Double, Qn As Double, Pline As Double
-            Dim TotalW As Long
+            Dim TotalW As Double
             Dim Tres As Double, TotalR As Double, FS As Double, Fs2 As Double
             Dim kaT As Double, kach As Double, VPh As Double, VPh2 As Double
             ' The 1000 and 45 values stay for any level the angle loop does not improve. Index 0,
@@ -556,9 +556,9 @@ Module MOD_SlurryTrench
                 MySLcomb.ThetaPanel(I) = 45
                 MySLcomb.ThetaPanel2(I) = 45
             Next I
-            ' yy1 is the depth of the water table below the top of layer 1; it is negative when
-            ' water stands above.
-            Dim yy1 As Double = MyB.MyLayers(1).EL - WaterEL
+            ' yy1 is the depth of the water table below the trench top, the datum of PressureH; it
+            ' is negative when water stands above.
+            Dim yy1 As Double = MySLcomb.EL(0) - WaterEL
             Dim qql As Integer
             Dim TestVar As Integer
             Dim MypsCode As Integer
@@ -883,8 +883,7 @@ Module MOD_SlurryTrench
                     PassB = pheiW / Math.Cos(((yj) * Math.PI) / 180.0#)
                     ' PassB / (PressureH / cos yj) reduces to pheiW / PressureH, the
                     ' depth-weighted mean of tan φ above this level, so this is Qn times the
-                    ' average friction coefficient. TotalW is a Long, so the result is rounded to
-                    ' a whole number.
+                    ' average friction coefficient.
                     TotalW = ((Qn * PassB) / ((PressureH) / Math.Cos(((yj) * Math.PI) / 180.0#)))
                     ' With vertical slices the base friction is VerSur, built from the uncapped
                     ' stresses MyEH2. IncludeFluidFriction adds the net slurry-minus-water force
@@ -910,8 +909,8 @@ Module MOD_SlurryTrench
                         MySLcomb.MyPub(I) = Pub
                         MySLcomb.MyQn(I) = Qn
                         MySLcomb.MyTc(I) = Tc
-                        MySLcomb.MyTq(I) = Tp
-                        MySLcomb.MyTp(I) = Tq
+                        MySLcomb.MyTq(I) = Tq
+                        MySLcomb.MyTp(I) = Tp
                         MySLcomb.MyTres(I) = Tres
                         MySLcomb.MyTw(I) = TotalW
                         MySLcomb.FSpanel(I) = FS
