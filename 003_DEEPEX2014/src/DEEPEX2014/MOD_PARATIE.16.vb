@@ -568,6 +568,80 @@ Partial Module MOD_PARATIE
     ''' Writes u-kapeak and d-kapeak lines for layers flagged True in a per-layer IsCL. There is no
     ''' per-stage overload here, so the flag applies at every stage.
     ''' </summary>
+    Public Function PAR_CHANGE_KaPEAK(ByRef IsCL() As Boolean, ByRef MyB As MOD_BoringClass.Boring, ByRef MyKApkU(,) As Double, ByRef MyKApkD(,) As Double, ByRef MyKApkB() As Double, ByVal MyN As Integer, ByVal nL1 As Integer, ByVal isSIDE As Integer, ByRef tempSpace As String, ByRef MyWname As String, ByRef LayerBaseDes As String) As String
+        Dim out1 As String = ""
+        Dim tempWN As String
+        If MyWname = "" Then
+        Else
+            tempWN = " " & MyWname
+        End If
+        Dim j As Integer = nL1
+
+        ' Layers flagged False give "", matching the other one-dimensional overloads.
+        If IsCL(j) Then
+            Select Case isSIDE
+                Case -1
+                    If MyN = 0 Then
+                        If MyKApkB(j) = MyKApkU(j, MyN) Then
+                        Else
+                            out1 = out1 & tempSpace & "change " & LayerBaseDes & j & " u-kapeak " & Math.Round(MyKApkU(j, MyN), 4) & tempWN & vbCrLf
+                        End If
+                    Else
+                        If MyKApkU(j, MyN) = MyKApkU(j, MyN - 1) Then
+                        Else
+                            out1 = out1 & tempSpace & "change " & LayerBaseDes & j & " u-kapeak " & Math.Round(MyKApkU(j, MyN), 4) & tempWN & vbCrLf
+                        End If
+                    End If
+                Case 0
+                    If MyN = 0 Then
+                        ' At stage 0 both the u- and the d- peak values are compared with the
+                        ' single base MyKApkB(j). A side that equals the base writes no line even
+                        ' if the other side differs.
+                        If MyKApkB(j) = MyKApkU(j, MyN) Then
+                        Else
+                            out1 = out1 & tempSpace & "change " & LayerBaseDes & j & " u-kapeak " & Math.Round(MyKApkU(j, MyN), 4) & tempWN & vbCrLf
+                        End If
+                    Else
+                        If MyKApkU(j, MyN) = MyKApkU(j, MyN - 1) Then
+                        Else
+                            out1 = out1 & tempSpace & "change " & LayerBaseDes & j & " u-kapeak " & Math.Round(MyKApkU(j, MyN), 4) & tempWN & vbCrLf
+                        End If
+                    End If
+
+                    If MyN = 0 Then
+                        If MyKApkB(j) = MyKApkD(j, MyN) Then
+                        Else
+                            out1 = out1 & tempSpace & "change " & LayerBaseDes & j & " d-kapeak " & Math.Round(MyKApkD(j, MyN), 4) & tempWN & vbCrLf
+                        End If
+                    Else
+                        If MyKApkD(j, MyN) = MyKApkD(j, MyN - 1) Then
+                        Else
+                            out1 = out1 & tempSpace & "change " & LayerBaseDes & j & " d-kapeak " & Math.Round(MyKApkD(j, MyN), 4) & tempWN & vbCrLf
+                        End If
+                    End If
+                Case 1
+                    If MyN = 0 Then
+                        If MyKApkB(j) = MyKApkD(j, MyN) Then
+                        Else
+                            out1 = out1 & tempSpace & "change " & LayerBaseDes & j & " d-kapeak " & Math.Round(MyKApkD(j, MyN), 4) & tempWN & vbCrLf
+                        End If
+                    Else
+                        If MyKApkD(j, MyN) = MyKApkD(j, MyN - 1) Then
+                        Else
+                            out1 = out1 & tempSpace & "change " & LayerBaseDes & j & " d-kapeak " & Math.Round(MyKApkD(j, MyN), 4) & tempWN & vbCrLf
+                        End If
+                    End If
+            End Select
+        Else
+            'NOTHING
+        End If
+
+        If out1 <> "" Then
+            Return out1
+        Else
+            Return ""
+        End If
+    End Function
 
 
 End Module

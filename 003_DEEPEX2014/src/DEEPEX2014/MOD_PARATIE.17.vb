@@ -20,12 +20,6 @@ Namespace DEEPEX2014
 Partial Module MOD_PARATIE
 
 
-    ' Per-layer IsCL: the layer's flag holds at every stage; forwards to the per-stage form.
-    Public Function PAR_CHANGE_KaPEAK(ByRef IsCL() As Boolean, ByRef MyB As MOD_BoringClass.Boring, ByRef MyKApkU(,) As Double, ByRef MyKApkD(,) As Double, ByRef MyKApkB() As Double, MyN As Integer, nL1 As Integer, isSIDE As Integer, ByRef tempSpace As String, ByRef MyWname As String, ByRef LayerBaseDes As String) As String
-        Dim IsCL2(nL1, MyN) As Boolean
-        IsCL2(nL1, MyN) = IsCL(nL1)
-        Return PAR_CHANGE_KaPEAK(IsCL2, MyB, MyKApkU, MyKApkD, MyKApkB, MyN, nL1, isSIDE, tempSpace, MyWname, LayerBaseDes)
-    End Function
     Public Function PAR_CHANGE_KaPEAK(ByRef IsCL(,) As Boolean, ByRef MyB As MOD_BoringClass.Boring, ByRef MyKApkU(,) As Double, ByRef MyKApkD(,) As Double, ByRef MyKApkB() As Double, MyN As Integer, nL1 As Integer, isSIDE As Integer, ByRef tempSpace As String, ByRef MyWname As String, ByRef LayerBaseDes As String) As String
         PAR_CHANGE_KaPEAK = ""
         Dim L1 As Integer
