@@ -158,13 +158,13 @@ Public Class FormsTests
 
     <Fact>
     Public Sub LicenceModeChosenIsHandedBackAndTheCodeDialogsAreRefused()
-        ' FRM_RemoteDX: GetVals and val of New FRM_LicenseSelection(mode)
-        Dim tm = OnDialog(Of FRM_LicenseSelection)(
+        ' FRM_RemoteDX: GetVals and val of New FRM_LicenseMethod(mode)
+        Dim tm = OnDialog(Of FRM_LicenseMethod)(
             Sub(d)
-                Ctl(Of RadioButton)(d, "RB_NetworkUSB").Checked = True
+                Ctl(Of RadioButton)(d, "RB_USB_NET").Checked = True
                 Ctl(Of Button)(d, "BTN_OK").PerformClick()
             End Sub)
-        Dim F As New FRM_LicenseSelection(1)   ' USB
+        Dim F As New FRM_LicenseMethod(1)   ' USB
         tm.Dispose()
         Assert.True(F.GetVals)
         Assert.Equal(2, F.val)   ' network USB, the mode the callers then check the network for

@@ -82,7 +82,7 @@ Partial Public Class DeepMainElegant
                 FileClose(iFile)
 
             End If
-            Dim frm = New FRM_LicenseSelection(DXremote.LicenseMode)
+            Dim frm = New FRM_LicenseMethod(DXremote.LicenseMode)
             Dim retpressed = frm.GetVals
             If retpressed Then
                 DXremote.LicenseMode = frm.val

@@ -211,7 +211,7 @@ Public Class FRM_RemoteDX
             DXremote.LicenseMode = t1
             FileClose(filenum)
         End If
-        Dim lset As FRM_LicenseSelection = New FRM_LicenseSelection(DXremote.LicenseMode)
+        Dim lset As FRM_LicenseMethod = New FRM_LicenseMethod(DXremote.LicenseMode)
         licensingOption = LicensingOptionsToNew(lset.val)
         DXremote.LicenseMode = lset.val
         ' The settings file is rewritten only when lset.GetVals is set.
