@@ -2,7 +2,7 @@
 Namespace DEEPEX2014
 Partial Module MOD_Parameters
     Public Enum eLicsenMode
-        Licensed
+        Licensed = DXremoteCheck.LicenseMode_DeepEXcloud   ' the cloud licence
     End Enum
 End Module
 End Namespace
