@@ -3,7 +3,7 @@ Imports System.Reflection
 Imports DEEPEX2014
 
 ''' <summary>
-''' The handlers of issue 12 on the opened forms: each form is opened as its caller opens it, on a new
+''' The handlers written for the forms' events that no code handled, on the opened forms: each form is opened as its caller opens it, on a new
 ''' project made by the program's own start; a value is typed and validated as WinForms does on a focus
 ''' change, and read back from the object that the form edits.
 ''' </summary>

@@ -1,4 +1,4 @@
-' Handler for an event of FRM_BuildingDamageCostProfiles that no code handled (issue 12).
+' Handler for an event of FRM_BuildingDamageCostProfiles that no code handled.
 Namespace DEEPEX2014
 Partial Class FRM_BuildingDamageCostProfiles
 

@@ -1,4 +1,4 @@
-' Handlers for events of FRM_StructuralMaterials that no code handled (issue 12), with the panel
+' Handlers for events of FRM_StructuralMaterials that no code handled, with the panel
 ' fillers that the list handlers and the import buttons call. They follow the timber and GFRP
 ' handlers: Validating checks the number, Validated stores it into the selected material.
 

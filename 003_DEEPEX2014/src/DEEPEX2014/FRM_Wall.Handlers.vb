@@ -1,4 +1,4 @@
-' Handlers for events of FRM_Wall that no code handled (issue 12). They follow the sibling
+' Handlers for events of FRM_Wall that no code handled. They follow the sibling
 ' handlers: Validating checks the number, Validated stores it into the wall being edited.
 
 Namespace DEEPEX2014

@@ -1,4 +1,4 @@
-' Handlers for events of FRM_liningSections that no code handled (issue 12), written as the sibling
+' Handlers for events of FRM_liningSections that no code handled, written as the sibling
 ' TXT_COR_*_Validated handlers: each value goes to the corrugated sheet of the selected section.
 
 Namespace DEEPEX2014

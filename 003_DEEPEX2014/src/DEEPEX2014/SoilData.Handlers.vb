@@ -1,4 +1,4 @@
-' Handlers for events of SoilData that no code handled (issue 12). As the sibling handlers, each
+' Handlers for events of SoilData that no code handled. As the sibling handlers, each
 ' edits MySoils(SoilList1.SelectedIndex + 1), the copy of the selected soil that OK writes back.
 Namespace DEEPEX2014
 Partial Public Class SoilData
