@@ -17,21 +17,21 @@ namespace ValriLix.Dtm
             var result = new List<sDtmTriangleL>();
             int n = vertices.Count;
             if (n < 3) return result;
-            double minX = double.MaxValue, minY = double.MaxValue, maxX = double.MinValue, maxY = double.MinValue;
-            foreach (sDtmVertexL v in vertices)
-            {
-                minX = Math.Min(minX, v.x); minY = Math.Min(minY, v.y); maxX = Math.Max(maxX, v.x); maxY = Math.Max(maxY, v.y);
-            }
-            double d = Math.Max(maxX - minX, maxY - minY) * 20 + 1, mx = (minX + maxX) / 2, my = (minY + maxY) / 2;
-            var px = new double[n + 3];
-            var py = new double[n + 3];
+            // Vertex n is a ghost beyond the hull: a triangle (a, b, n) lies outside the hull edge a-b,
+            // so the triangles that stay cover the convex hull of the points.
+            var px = new double[n];
+            var py = new double[n];
             for (int i = 0; i < n; i++) { px[i] = vertices[i].x; py[i] = vertices[i].y; }
-            px[n] = mx - d; py[n] = my - d;
-            px[n + 1] = mx + d; py[n + 1] = my - d;
-            px[n + 2] = mx; py[n + 2] = my + d;
+            int i1 = -1, i2 = -1;
+            for (int i = 1; i < n && i2 < 0; i++)
+                if (i1 < 0) { if (px[i] != px[0] || py[i] != py[0]) i1 = i; }
+                else if (Orient(0, i1, i, px, py) != 0) i2 = i;
+            if (i2 < 0) return result;
+            if (Orient(0, i1, i2, px, py) < 0) { int s = i1; i1 = i2; i2 = s; }
 
-            var tris = new List<Tri> { Make(n, n + 1, n + 2, px, py) };
+            var tris = new List<Tri> { Make(0, i1, i2, px, py), Make(i1, 0, n, px, py), Make(i2, i1, n, px, py), Make(0, i2, n, px, py) };
             var used = new HashSet<string>();
+            foreach (int i in new[] { 0, i1, i2 }) used.Add(px[i].ToString("R") + ";" + py[i].ToString("R"));
             for (int i = 0; i < n; i++)
             {
                 if (!used.Add(px[i].ToString("R") + ";" + py[i].ToString("R"))) continue;
@@ -39,8 +39,9 @@ namespace ValriLix.Dtm
                 var keep = new List<Tri>(tris.Count);
                 foreach (Tri t in tris)
                 {
-                    double ddx = px[i] - t.cx, ddy = py[i] - t.cy;
-                    if (ddx * ddx + ddy * ddy < t.r2)
+                    double ddx = px[i] - t.cx, ddy = py[i] - t.cy, o = t.c == n ? Orient(t.a, t.b, i, px, py) : 0;
+                    // a ghost's circle is the side beyond its edge, with the open edge itself
+                    if (t.c == n ? o > 0 || o == 0 && (px[i] - px[t.a]) * (px[i] - px[t.b]) + (py[i] - py[t.a]) * (py[i] - py[t.b]) < 0 : ddx * ddx + ddy * ddy < t.r2)
                     {
                         edges.Add(new[] { t.a, t.b }); edges.Add(new[] { t.b, t.c }); edges.Add(new[] { t.c, t.a });
                     }
@@ -57,7 +58,7 @@ namespace ValriLix.Dtm
             }
             foreach (Tri t in tris)
             {
-                if (t.a >= n || t.b >= n || t.c >= n) continue;
+                if (t.c == n) continue;
                 var st = new sDtmTriangleL(t.a, t.b, t.c);
                 if (st.isClockwise(vertices)) { st.v1 = t.c; st.v2 = t.b; }
                 result.Add(st);
@@ -65,8 +66,17 @@ namespace ValriLix.Dtm
             return result;
         }
 
+        private static double Orient(int a, int b, int c, double[] px, double[] py)
+        {
+            return (px[b] - px[a]) * (py[c] - py[a]) - (py[b] - py[a]) * (px[c] - px[a]);
+        }
+
         private static Tri Make(int a, int b, int c, double[] px, double[] py)
         {
+            int g = px.Length;
+            if (a == g) return Make(b, c, a, px, py);
+            if (b == g) return Make(c, a, b, px, py);
+            if (c == g) return new Tri { a = a, b = b, c = c };
             double ax = px[a], ay = py[a], bx = px[b], by = py[b], cx = px[c], cy = py[c];
             double dd = 2 * (ax * (by - cy) + bx * (cy - ay) + cx * (ay - by));
             var t = new Tri { a = a, b = b, c = c };
