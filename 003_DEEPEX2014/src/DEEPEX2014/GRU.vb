@@ -14,7 +14,7 @@ Public Class GRU
     ''' </summary>
     Public Shared Function RunGru(ByRef X_Train As List(Of Double), ByRef Y_Train As List(Of Double), ByRef X_Test As List(Of Double), ByRef LoadingScreen As FRM_AI_Loading_Screen) As List(Of Double)
         Dim DocumentFolder = MOD_DesignSections.GetDeepEXDocumentsFolder
-        Dim Directory As String = DocumentFolder & "\" & ModMain.TemporaryFilesDirectory & "python\Data\G_Data.json"
+        Dim Directory As String = DocumentFolder & "\" & ModMain.TemporaryFilesDirectory & "Python\Data\G_Data.json"
         Dim ParentDirectory As String = ModMain.ParentDirectory
         ' The JSON file has to exist before the script runs, because its path is what the script
         ' is given as input.

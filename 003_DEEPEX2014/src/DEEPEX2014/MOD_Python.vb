@@ -22,7 +22,9 @@ Public Class MOD_Python
         Dim program_path = MOD_DesignSections.GetDeepEXDocumentsFolder()
 
         Dim proc_start_info As New ProcessStartInfo
-        proc_start_info.FileName = """" & pythonExe & """"
+        ' The program's path is given as it is: ProcessStartInfo quotes it where needed, and a path
+        ' in quotes is not found under Mono.
+        proc_start_info.FileName = pythonExe
         ' Script path and JSON are each wrapped in double quotes so spaces inside them stay within
         ' one argument.
         proc_start_info.Arguments = """" & pythonScript & """" & " " & """" & json & """"
