@@ -516,7 +516,6 @@ Partial Public Class DeepMainElegant
             Dim strPath As String = ParentDirectory
 
             Dim my3Dapp As String = strPath & "BLDG\Deepex-1.exe"
-            If VersionRelease = False Then my3Dapp = "C:\Program Files\DeepEX2021\BLDG\Deepex-1.exe" 'ultimately load the release version, but for now lets keep it open to make developing easier.
             ' Shell starts the viewer and returns immediately without waiting for it. Launch
             ' failures are reported with the localised message strings.
             Shell(my3Dapp, AppWinStyle.MaximizedFocus)
