@@ -7,9 +7,9 @@ namespace ValriLix
     /// </summary>
     public class sVector3
     {
-        public double x;
-        public double y;
-        public double z;
+        public double x { get; set; }
+        public double y { get; set; }
+        public double z { get; set; }
 
         public sVector3() { }
 

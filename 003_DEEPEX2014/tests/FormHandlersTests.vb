@@ -248,6 +248,28 @@ Public Class FormHandlersTests
     End Sub
 
     <Fact>
+    Public Sub SurveyReadingsShowInTheImportGridUnderTheirHeaders()
+        ' a survey file of two readings and a bad line, read by the import's own reader and shown
+        ' in the form's grid, whose columns are looked up by the readings' member names
+        Dim csv = IO.Path.GetTempFileName()
+        IO.File.WriteAllLines(csv, {"TP1,Wall,2026-01-05,1000.5,2000.25,99.962", "bad line", "TP2,Wall,2026-01-05,1010,2000,99.9"})
+        Dim shown As Boolean
+        OpenDialog("FRM_TopoMonitoringImport",
+            Sub(f)
+                Dim D As DataGridView = M(f, "DGV")
+                D.DataSource = ValriLix.FileIO.Import.ImportMonitoringCoordFile(csv)
+                Assert.Equal(2, D.Rows.Count - If(D.AllowUserToAddRows, 1, 0))
+                Assert.Equal("Easting", D.Columns("x").HeaderText)
+                Assert.Equal(3, D.Columns("x").DisplayIndex)
+                Assert.Equal("1000.5", CStr(D.Rows(0).Cells("x").Value))
+                Assert.Equal("Control Point Name", D.Columns("MeasurementSet").HeaderText)
+                shown = True
+            End Sub)
+        IO.File.Delete(csv)
+        Assert.True(shown)
+    End Sub
+
+    <Fact>
     Public Sub ADeletedCostCategoryRowLeavesTheGridShowingTheProfile()
         OpenDialog("FRM_BuildingDamageCostProfiles",
             Sub(f)

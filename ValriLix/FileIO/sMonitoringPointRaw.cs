@@ -6,9 +6,9 @@ namespace ValriLix.FileIO
     /// </summary>
     public class sMonitoringPointRaw : sVector3
     {
-        public string Name;
-        public string MeasurementSet;
-        public string TimeStamp;
+        public string Name { get; set; }
+        public string MeasurementSet { get; set; }
+        public string TimeStamp { get; set; }
 
         public sMonitoringPointRaw() : base() { }
     }
