@@ -422,8 +422,8 @@ Exit_File_Not_Saved:
         Dim mySectionIsCalculatedBefore() As Boolean
         Dim tempY As Integer
         Dim OffsetY As Integer
-        ' Cleared at the end on every path, including cancel and a failed load, because ExitSub
-        ' falls through to the end.
+        ' Cleared at the end on every path, including a failed load, because ExitSub falls
+        ' through to the end; a cancelled dialog clears it and leaves at once, changing nothing.
         DEEPEX2014.FileIsBeingOpened = True
         If MyFileToOpen = "" Then
             If VersionIsQuayWallOnly Then
@@ -436,7 +436,8 @@ Exit_File_Not_Saved:
                 End If
             End If
             If OpenFileDialog1.ShowDialog() <> Windows.Forms.DialogResult.OK Then
-                GoTo ExitSub
+                DEEPEX2014.FileIsBeingOpened = False
+                Exit Sub
             Else
                 MyFileToOpen = OpenFileDialog1.FileName
                 Call AddRecentFile(MyFileToOpen)
@@ -497,7 +498,7 @@ Exit_File_Not_Saved:
             End If
         End If
 ExitSub:
-        ' Runs on every path, so after a cancel it shows an empty file name.
+        ' Runs on every path but a cancelled dialog, so after a failed load it still names the file.
         TXT_CalgMSG.Text = "New file opened: " + MyFileToOpen
         TXT_Anal_PRG.Text = " "
         Try
@@ -531,7 +532,7 @@ ExitSub:
         ProgressBar1.Hide()
         Try
             ' Reapplies the calculated flags read at load after all refresh steps, so they end as
-            ' stored in the file. After a cancel the array is Nothing; the exception is caught.
+            ' stored in the file. After a failed load the array is Nothing; the exception is caught.
             For X = 0 To Project3D.DesignSections.GetUpperBound(0)
                 Project3D.DesignSections(X).IsCalculated = mySectionIsCalculatedBefore(X)
             Next X
@@ -554,7 +555,7 @@ ExitSub:
 
         If Project3D.FEM3D_SAVED Then
         End If
-        ' Stays False after a cancel, because InternallyCalculated is never assigned then.
+        ' Stays False after a failed load, because InternallyCalculated is never assigned then.
         IsCalculated = InternallyCalculated
         MyTabsAreUpdatingNow = False 'can update again;  must be called since may have ben set to true earlier.
         DEEPEX2014.FileIsBeingOpened = False

@@ -189,6 +189,7 @@ Partial Class DeepMainElegant
         Me.RibbonGroup65 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup65", .Text = "RibbonGroup65"}
         Me.Label19 = New Elegant.Ui.Label() With {.Name = "Label19", .Text = "Label19"}
         Me.CBX_DrawItemToGraphics = New Elegant.Ui.ComboBox() With {.Name = "CBX_DrawItemToGraphics"}
+        Me.CBX_DrawItemToGraphics.Items.AddRange(New Object() {"Wall", "Supports", "Line loads", "Soil layers", "Surface point", "Surface line", "Boring section", "Groundwater", "Footing", "Surcharges"})
         Me.RibbonGroup66 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup66", .Text = "RibbonGroup66"}
         Me.MNU_Gen3D = New Elegant.Ui.Button() With {.Name = "MNU_Gen3D", .Text = "Gen3D"}
         Me.RBTN_CostOptions = New Elegant.Ui.Button() With {.Name = "RBTN_CostOptions", .Text = "CostOptions"}
@@ -377,6 +378,7 @@ Partial Class DeepMainElegant
         Me.RBTM_CONC_EC2_1993 = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_EC2_1993", .Text = "CONC EC2 1993"}
         Me.RBTM_CONC_ACI2002 = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_ACI2002", .Text = "CONC ACI2002"}
         Me.listMeasurementUnits = New Elegant.Ui.ComboBox() With {.Name = "listMeasurementUnits"}
+        Me.listMeasurementUnits.Items.AddRange(New Object() {"English Units (kips, ft, inches)", "Metric Units (kN, m, cm)", "Metric Units (N, m, mm)", "Engineering Metric Units (Tons, m, cm)", "Engineering Metric Units (kgf, m, cm)", "Consistent SI (kN, m, m)"})
         Me.listLanguages = New Elegant.Ui.ComboBox() With {.Name = "listLanguages"}
         Me.PopupMenu22 = New Elegant.Ui.PopupMenu()
         Me.RBTM_Surface_Reset = New Elegant.Ui.Button() With {.Name = "RBTM_Surface_Reset", .Text = "Surface Reset"}
@@ -1232,8 +1234,10 @@ Partial Class DeepMainElegant
         Me.BTN_AutoPlay = New Elegant.Ui.Button() With {.Name = "BTN_AutoPlay", .Text = "AutoPlay"}
         Me.CHK_UseTimeLine = New Elegant.Ui.CheckBox() With {.Name = "CHK_UseTimeLine", .Text = "UseTimeLine"}
         Me.CBX_DisplacementType = New Elegant.Ui.ComboBox() With {.Name = "CBX_DisplacementType"}
+        Me.CBX_DisplacementType.Items.AddRange(New Object() {"Cumulative A", "Rotated A", "Difference A", "Incremental deviation A", "Checksum A", "Vertical A", "Vector", "Incremental A"})
         Me.Panel27 = New Elegant.Ui.Panel() With {.Name = "Panel27"}
         Me.CBX_TimeInterval = New Elegant.Ui.ComboBox() With {.Name = "CBX_TimeInterval"}
+        Me.CBX_TimeInterval.Items.AddRange(New Object() {"Daily", "Weekly", "Monthly", "Yearly"})
         Me.Panel28 = New Elegant.Ui.Panel() With {.Name = "Panel28"}
         Me.TXT_Wait = New Elegant.Ui.TextBox() With {.Name = "TXT_Wait"}
         Me.Separator141 = New Elegant.Ui.Separator() With {.Name = "Separator141"}

@@ -297,6 +297,9 @@ Namespace DEEPEX2014
                 End Try
 
 AddTabs:
+                ' Mono raises SelectedIndexChanged when the first page is added (Windows does not);
+                ' its handler would redraw and rebuild these tabs while they are being added.
+                RemoveHandler TB.SelectedIndexChanged, AddressOf TBStages_IndexChanged
                 Try
 
                     AlreadyCheckedN = DS.Staging(0).S.Count - 1
@@ -322,6 +325,7 @@ AddTabs:
 
                 Catch ex As Exception
                 End Try
+                AddHandler TB.SelectedIndexChanged, AddressOf TBStages_IndexChanged
                 ' Cleared only after a full rebuild. The trim path above clears
                 ' UpdateFormMainNewTabsNow instead.
                 UpdateTabStagesNow = False

@@ -146,7 +146,7 @@ Partial Module MOD_Helical
                             Dim localName As String = xi.LocalName
                             Select Case localName
                                 Case "HelicalPlate"
-                                    Dim numberID As Integer = CInt(xi.Attributes.Item("ID").InnerText)
+                                    Dim numberID As Integer = CInt(xi.Attributes("ID").InnerText)
                                     Dim tempHelicalPlate As New Helical_Plate()
                                     tempHelicalPlate.ReadFromXML(xi)
                                     MyPlates.Add(tempHelicalPlate)

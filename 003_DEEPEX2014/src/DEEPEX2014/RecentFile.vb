@@ -4,10 +4,10 @@ Public Class RecentFile
     Private myFileName As String
 
     Public Sub New(ByVal fileFullPath As String)
-        ' The path must contain a backslash, or Substring gets length -1 and throws. Example:
-        ' "C:\Work\plan.dwg" gives folder "C:\Work" and name "plan.dwg".
-        myFilePath = fileFullPath.Substring(0, fileFullPath.LastIndexOf("\"))
-        myFileName = fileFullPath.Substring(fileFullPath.LastIndexOf("\") + 1)
+        ' The path is cut at its last backslash or slash. Example: "C:\Work\plan.dwg" gives
+        ' folder "C:\Work" and name "plan.dwg"; "/home/a/plan.dwg" gives "/home/a" and "plan.dwg".
+        myFilePath = fileFullPath.Substring(0, fileFullPath.LastIndexOfAny({"\"c, "/"c}))
+        myFileName = fileFullPath.Substring(fileFullPath.LastIndexOfAny({"\"c, "/"c}) + 1)
     End Sub
     Public ReadOnly Property FilePath() As String
         Get
