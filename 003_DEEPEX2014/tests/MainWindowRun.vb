@@ -16,6 +16,7 @@ Module MainWindowRun
 
     <STAThread()>
     Sub Main()
+        If Environment.GetCommandLineArgs().Contains("saveopen") Then SaveOpenRun.Run() : Return
         ModMain.VersionRelease = False
         Probe.Start()
         DeepMainElegant.Main(New String() {})
