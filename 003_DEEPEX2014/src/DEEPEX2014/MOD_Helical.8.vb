@@ -82,11 +82,9 @@ Partial Module MOD_Helical
                     HelicalPlateConfigs(ic).WriteToXML(x, ic.ToString)
                 Next
             End If
-            ' Style to write tiebacks
-            WriteTiebackToXML(x, MyTB, "MyTB")
-            ' The tieback is written inside the configurations element, so this first EndElement
-            ' closes HelicalPileConfigurations and the next one closes HelicalSection.
             x.WriteEndElement()
+            ' Style to write tiebacks: in HelicalSection, where ReadFromXML reads its TiebackSection.
+            WriteTiebackToXML(x, MyTB, "MyTB")
             x.WriteEndElement()
         End Sub
         Sub ReadFromXML(ByRef xL As XmlNode, ByRef UnitSystem As Integer, ByRef MyI As ProjectInformation)
