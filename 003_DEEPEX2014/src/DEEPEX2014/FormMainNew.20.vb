@@ -241,6 +241,12 @@ Namespace DEEPEX2014
 
         Private Sub ToolBar1_ButtonClick(ByVal sender As Object, ByVal e As ToolBarButtonClickEventArgs)
         End Sub
+        ''' <summary>
+        ''' Set while Update_TBstages clears and refills the tabs: Mono raises SelectedIndexChanged
+        ''' when TabPages.Clear empties them and when the first tab is added, which .NET does not,
+        ''' and the handler's redraw would start the rebuild again from inside it.
+        ''' </summary>
+        Private TabsRebuilding As Boolean
         Private Sub Update_TBstages(ByRef DS As DesignSection, ByRef TB As TabControl)
             Dim StageName As String
             Dim h As Integer
@@ -267,6 +273,7 @@ Namespace DEEPEX2014
                 End If
             End If
 
+            TabsRebuilding = True
             Try
                 AlreadyCheckedN = TB.TabPages.Count - 1
                 If Not FileIsBeingOpened Then
@@ -297,9 +304,6 @@ Namespace DEEPEX2014
                 End Try
 
 AddTabs:
-                ' Mono raises SelectedIndexChanged when the first page is added (Windows does not);
-                ' its handler would redraw and rebuild these tabs while they are being added.
-                RemoveHandler TB.SelectedIndexChanged, AddressOf TBStages_IndexChanged
                 Try
 
                     AlreadyCheckedN = DS.Staging(0).S.Count - 1
@@ -325,16 +329,17 @@ AddTabs:
 
                 Catch ex As Exception
                 End Try
-                AddHandler TB.SelectedIndexChanged, AddressOf TBStages_IndexChanged
                 ' Cleared only after a full rebuild. The trim path above clears
                 ' UpdateFormMainNewTabsNow instead.
                 UpdateTabStagesNow = False
             End If
+            TabsRebuilding = False
 
         End Sub
 
         Public Sub TBStages_IndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles TBC_Stages.SelectedIndexChanged, TBC_Stages.TabIndexChanged
             Dim CurrSelectedIndex As Integer
+            If TabsRebuilding Then Exit Sub
             If UpdateFormMainNewTabsNow Then ' FormMainNew and Form3Dnew are given a priority. Everywhere else the stage tabs use UpdateTabStagesNow
                 ' Read StageCur before the flag is cleared and SelectedIndex is set, because
                 ' setting SelectedIndex can raise this event again. With the flag already False,
