@@ -82,11 +82,9 @@ Partial Module MOD_Helical
                     HelicalPlateConfigs(ic).WriteToXML(x, ic.ToString)
                 Next
             End If
-            ' Style to write tiebacks
-            WriteTiebackToXML(x, MyTB, "MyTB")
-            ' The tieback is written inside the configurations element, so this first EndElement
-            ' closes HelicalPileConfigurations and the next one closes HelicalSection.
             x.WriteEndElement()
+            ' Style to write tiebacks: in HelicalSection, where ReadFromXML reads its TiebackSection.
+            WriteTiebackToXML(x, MyTB, "MyTB")
             x.WriteEndElement()
         End Sub
         Sub ReadFromXML(ByRef xL As XmlNode, ByRef UnitSystem As Integer, ByRef MyI As ProjectInformation)
@@ -146,7 +144,7 @@ Partial Module MOD_Helical
                             Dim localName As String = xi.LocalName
                             Select Case localName
                                 Case "HelicalPlate"
-                                    Dim numberID As Integer = CInt(xi.Attributes.Item("ID").InnerText)
+                                    Dim numberID As Integer = CInt(xi.Attributes("ID").InnerText)
                                     Dim tempHelicalPlate As New Helical_Plate()
                                     tempHelicalPlate.ReadFromXML(xi)
                                     MyPlates.Add(tempHelicalPlate)
