@@ -96,7 +96,7 @@ Public Module MOD_LoadTest
                         For Each XPT As Xml.XmlNode In XR
                             ' Each point goes to the index in its ID attribute, so document order
                             ' does not matter.
-                            IP = XPT.Attributes.Item("ID").InnerText
+                            IP = XPT.Attributes("ID").InnerText
                             Select Case XPT.LocalName
                                 Case "PY_Point"
                                     For Each Xi As Xml.XmlNode In XPT.ChildNodes

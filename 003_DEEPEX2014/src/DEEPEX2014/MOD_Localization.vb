@@ -563,8 +563,8 @@ Public Module MOD_Localization
             If TypeOf (node) Is XmlElement Then
                 ' Each form element needs name and title attributes. A missing one makes Item
                 ' return Nothing and .Value throw, after the map has already been cleared.
-                formName = node.Attributes.Item("name").Value
-                formTitle = node.Attributes.Item("title").Value
+                formName = node.Attributes("name").Value
+                formTitle = node.Attributes("title").Value
 
                 ' When two form entries share a name, the first one wins. labelsSet stays Nothing
                 ' for the later entry, and the check before AddControl drops all of its controls.

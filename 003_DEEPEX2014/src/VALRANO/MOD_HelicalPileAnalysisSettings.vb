@@ -1465,7 +1465,7 @@ Public Module MOD_HelicalPileAnalysisSettings
                     ' there. The ID attribute is the zero-based index and must not exceed the
                     ' Points value.
                     Case "Point"
-                        Dim ID As Integer = CInt(X.Attributes.Item("ID").InnerText)
+                        Dim ID As Integer = CInt(X.Attributes("ID").InnerText)
 
                         For Each xi As XmlNode In X.ChildNodes
                             Select Case xi.LocalName
