@@ -54,12 +54,14 @@ namespace Elegant.Ui
         public void AddRange(object[] items) { base.AddRange(items); Changed?.Invoke(); }
         public new void Clear() { base.Clear(); Changed?.Invoke(); }
         public new bool Remove(object item) { bool r = base.Remove(item); Changed?.Invoke(); return r; }
+        public new void RemoveAt(int index) { base.RemoveAt(index); Changed?.Invoke(); }
     }
 
     public class GalleryCategoryList : List<GalleryItemCategory>
     {
         internal Action Changed;
         public void AddRange(GalleryItemCategory[] items) { base.AddRange(items); Changed?.Invoke(); }
+        public new void RemoveAt(int index) { base.RemoveAt(index); Changed?.Invoke(); }
     }
 
     public class Gallery : WF.FlowLayoutPanel, Control, System.ComponentModel.ISupportInitialize
