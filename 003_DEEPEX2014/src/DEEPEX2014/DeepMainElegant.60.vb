@@ -366,8 +366,8 @@ Partial Class DeepMainElegant
         ' Late-bound conversion of the Tag gives the status, since General, Temporary and
         ' Permanent share this handler. Each toggle's Tag must hold an integer.
         Dim nStatus As Integer = sender.Tag
-        ' The wall 1 handler passes UseTree False; the wall 2 handler passes True.
-        Dim UseTree As Boolean = False
+        ' The wall 1 handler passes wall index 0 in UseTree; the wall 2 handler passes 1.
+        Dim UseTree As Integer = 0
 
         DeepCommandCenter.ApplyWallConditionDS(Project3D.DesignSections, nDesignSection, UseTree, nStage, nStatus, True, False, False, True)
 
@@ -386,7 +386,7 @@ Partial Class DeepMainElegant
 
         Dim nStage As Integer = Project3D.DesignSections(nDesignSection).StageCur
         Dim nStatus As Integer = sender.Tag
-        Dim UseTree As Boolean = True
+        Dim UseTree As Integer = 1
 
         DeepCommandCenter.ApplyWallConditionDS(Project3D.DesignSections, nDesignSection, UseTree, nStage, nStatus, True, False, False, True)
 

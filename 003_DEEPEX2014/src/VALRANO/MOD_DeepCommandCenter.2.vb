@@ -356,7 +356,7 @@ Partial Public Class DeepCommandCenters
     ''' ApplyWallCondition, so answers given at the prompts are reused for the linked sections
     ''' without asking again.
     ''' </summary>
-    Public Sub ApplyWallConditionDS(ByRef DS() As MOD_DesignSectionClass.DesignSection, ByRef DSIndex As Integer, ByRef Windex As Boolean,
+    Public Sub ApplyWallConditionDS(ByRef DS() As MOD_DesignSectionClass.DesignSection, ByRef DSIndex As Integer, ByRef Windex As Integer,
                                 ByRef iST As Integer,
                                 ByRef MyCondition As Integer,
                                 OptAskApplyToAllStages As Boolean,
@@ -394,7 +394,7 @@ Partial Public Class DeepCommandCenters
     ''' Writes MyCondition for the chosen walls and stages. It may show Yes/No prompts, and a Yes
     ''' sets OptApplyToAllWalls or OptApplyToAllStages to True for the caller.
     ''' </summary>
-    Public Sub ApplyWallCondition(ByRef DS As MOD_DesignSectionClass.DesignSection, ByRef Windex As Boolean,
+    Public Sub ApplyWallCondition(ByRef DS As MOD_DesignSectionClass.DesignSection, ByRef Windex As Integer,
                                 ByRef iST As Integer,
                                 ByRef MyCondition As Integer,
                                 ByRef OptAskApplyToAllStages As Boolean,
