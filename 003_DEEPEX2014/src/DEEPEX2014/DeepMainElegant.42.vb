@@ -147,6 +147,10 @@ Partial Public Class DeepMainElegant
         End If
 
         TimerGettingStarted.Start()
+        ' A dialog that ends its ShowDialog with Hide (as most of the program's do) leaves, under
+        ' Mono, the windows it disabled disabled; .NET enables them again. The window is enabled
+        ' once no dialog is shown.
+        AddHandler Application.Idle, Sub() If Not Enabled AndAlso Not Application.OpenForms.Cast(Of Form).Any(Function(f) f IsNot Me AndAlso f.Modal AndAlso f.Visible) Then Enabled = True
 
     End Sub
 

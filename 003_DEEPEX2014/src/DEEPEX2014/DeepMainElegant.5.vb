@@ -585,7 +585,9 @@ Partial Public Class DeepMainElegant
                     AppLog.WriteMSG("Default.deep file opened")
 
                 Catch ex As Exception
-
+                    ' OpenAFile clears the flag at its end, which a throw skips; left set, the
+                    ' views never rebuild their stage tabs.
+                    FileIsBeingOpened = False
                 End Try
             End If
         Else

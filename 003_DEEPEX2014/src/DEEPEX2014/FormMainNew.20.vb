@@ -241,6 +241,12 @@ Namespace DEEPEX2014
 
         Private Sub ToolBar1_ButtonClick(ByVal sender As Object, ByVal e As ToolBarButtonClickEventArgs)
         End Sub
+        ''' <summary>
+        ''' Set while Update_TBstages clears and refills the tabs: Mono raises SelectedIndexChanged
+        ''' when TabPages.Clear empties them and when the first tab is added, which .NET does not,
+        ''' and the handler's redraw would start the rebuild again from inside it.
+        ''' </summary>
+        Private TabsRebuilding As Boolean
         Private Sub Update_TBstages(ByRef DS As DesignSection, ByRef TB As TabControl)
             Dim StageName As String
             Dim h As Integer
@@ -267,6 +273,7 @@ Namespace DEEPEX2014
                 End If
             End If
 
+            TabsRebuilding = True
             Try
                 AlreadyCheckedN = TB.TabPages.Count - 1
                 If Not FileIsBeingOpened Then
@@ -326,11 +333,13 @@ AddTabs:
                 ' UpdateFormMainNewTabsNow instead.
                 UpdateTabStagesNow = False
             End If
+            TabsRebuilding = False
 
         End Sub
 
         Public Sub TBStages_IndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles TBC_Stages.SelectedIndexChanged, TBC_Stages.TabIndexChanged
             Dim CurrSelectedIndex As Integer
+            If TabsRebuilding Then Exit Sub
             If UpdateFormMainNewTabsNow Then ' FormMainNew and Form3Dnew are given a priority. Everywhere else the stage tabs use UpdateTabStagesNow
                 ' Read StageCur before the flag is cleared and SelectedIndex is set, because
                 ' setting SelectedIndex can raise this event again. With the flag already False,
