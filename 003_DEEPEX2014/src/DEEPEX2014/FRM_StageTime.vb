@@ -8,6 +8,10 @@ Public Class FRM_StageTime
     Private nST_T As Integer
     Private GetMyVals As Boolean = False
     Private nSectionCur As Integer
+    ' The dates each calendar last raised DateChanged with: Mono raises it on every SetDate and
+    ' SetSelectionRange, also when the selection stays the same, where .NET raises it only when
+    ' the selection changes; a repeat is skipped as .NET never raises it.
+    Private LastStart, LastEnd As Date
 
     ''' <summary>
     ''' Builds the form only to pass its controls to AddControlFormToXml. No stage data is loaded,
@@ -351,6 +355,8 @@ Public Class FRM_StageTime
         '' if the end date gives negative duration, reset 
 
         '' duration can be changed
+        If e.Start = LastEnd Then Exit Sub
+        LastEnd = e.Start
         Try
             ' An end before the start shown on CAL_START is rejected and the stored end restored.
             ' SetDate re-raises this event with that stored date. An end equal to the start is
@@ -386,7 +392,8 @@ Public Class FRM_StageTime
     Private Sub CAL_START_DateChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DateRangeEventArgs) Handles CAL_START.DateChanged
         ''global shift of start date
         ''no change on duration
-
+        If e.Start = LastStart Then Exit Sub
+        LastStart = e.Start
 
         Try
             Dim n1 As Integer

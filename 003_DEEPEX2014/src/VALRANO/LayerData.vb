@@ -1059,7 +1059,9 @@ Public Class LayerData : Inherits Form
         End Try
     End Sub
 
-    Private Sub DGV2_CellValidated(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DGV.CellValidated
+    ' CellEndEdit, which follows CellValidated once the typed value is in the cell: Mono raises
+    ' CellValidated before it stores the value, so the cell would still hold the old one here.
+    Private Sub DGV2_CellValidated(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DGV.CellEndEdit
         Dim i, j, b, k As Integer
         Dim myNewStr As String = ""
         Dim AutoKo, MyNumber1 As Double
