@@ -12,12 +12,36 @@ namespace Elegant.Ui
     {
         ApplicationMenu appMenu;
         WF.Button appButton;
-        public Ribbon() { Dock = WF.DockStyle.Top; Height = 128; }
+        const int PageHeight = 104;
+        /// <summary>Every tab page in the order it was added, also those hidden (taken off the tabs).</summary>
+        readonly System.Collections.Generic.List<RibbonTabPage> pages = new System.Collections.Generic.List<RibbonTabPage>();
+        public Ribbon() { Dock = WF.DockStyle.Top; Multiline = true; Height = 128; }
+        /// <summary>The tabs wrap onto more rows; the ribbon grows so that its pages keep their height.</summary>
+        protected override void OnLayout(WF.LayoutEventArgs e)
+        {
+            base.OnLayout(e);
+            int want = Height - DisplayRectangle.Height + PageHeight;
+            if (IsHandleCreated && DisplayRectangle.Height > 0 && want != Height) Height = want;
+            PlaceAppButton();
+        }
+        protected override void OnControlAdded(WF.ControlEventArgs e)
+        {
+            base.OnControlAdded(e);
+            if (e.Control is RibbonTabPage p && !pages.Contains(p)) { pages.Add(p); p.Owner = this; }
+        }
+        /// <summary>A hidden tab page is taken off the tabs, and put back in its place when shown again.</summary>
+        internal void ShowPage(RibbonTabPage p, bool show)
+        {
+            if (!show) { if (TabPages.Contains(p)) TabPages.Remove(p); return; }
+            if (TabPages.Contains(p)) return;
+            int at = 0;
+            foreach (var q in pages) { if (q == p) break; if (TabPages.Contains(q)) at++; }
+            TabPages.Insert(at, p);
+        }
         public string Id { get; set; }
         public WF.TabPage CurrentTabPage { get => SelectedTab; set => SelectedTab = value; }
         public ApplicationMenu ApplicationMenu { get => appMenu; set { appMenu = value; PlaceAppButton(); } }
         protected override void OnParentChanged(EventArgs e) { base.OnParentChanged(e); PlaceAppButton(); }
-        protected override void OnLayout(WF.LayoutEventArgs e) { base.OnLayout(e); PlaceAppButton(); }
         void PlaceAppButton()
         {
             if (appMenu == null || Parent == null) return;
@@ -34,6 +58,10 @@ namespace Elegant.Ui
 
     public class RibbonTabPage : WF.TabPage, Control
     {
+        internal Ribbon Owner;
+        bool shown = true;
+        /// <summary>As the library's tab: a hidden page is not offered among the ribbon's tabs.</summary>
+        public new bool Visible { get => shown; set { if (shown == value) return; shown = value; Owner?.ShowPage(this, value); } }
         public string Id { get; set; }
         public string KeyTip { get; set; }
         /// <summary>Lines the visible groups up from left to right, in the order they were added.</summary>

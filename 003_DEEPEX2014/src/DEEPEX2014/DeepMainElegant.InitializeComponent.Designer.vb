@@ -25,50 +25,50 @@ Partial Class DeepMainElegant
 
     Private Sub InitializeComponentPart1()
         Me.Ribbon1 = New Elegant.Ui.Ribbon() With {.Name = "Ribbon1"}
-        Me.RibbonTabPage6 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage6", .Text = "RibbonTabPage6"}
-        Me.RibbonTabPage1 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage1", .Text = "RibbonTabPage1"}
-        Me.panelInfo = New Elegant.Ui.RibbonGroup() With {.Name = "panelInfo", .Text = "panelInfo"}
-        Me.RibbonTabPage2 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage2", .Text = "RibbonTabPage2"}
-        Me.RibbonTabPage5 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage5", .Text = "RibbonTabPage5"}
+        Me.RibbonTabPage6 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage6", .Text = "Help"}
+        Me.RibbonTabPage1 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage1", .Text = "Project"}
+        Me.panelInfo = New Elegant.Ui.RibbonGroup() With {.Name = "panelInfo", .Text = "Project"}
+        Me.RibbonTabPage2 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage2", .Text = "Batch tests"}
+        Me.RibbonTabPage5 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage5", .Text = "Model"}
         Me.formFrameSkinner = New Elegant.Ui.FormFrameSkinner() With {.Form = Me}
-        Me.RibbonGroupPanel19 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel19", .Text = "RibbonGroupPanel19"}
-        Me.RibbonGroupPanel32 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel32", .Text = "RibbonGroupPanel32"}
-        Me.RibbonGroupPanel1 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel1", .Text = "RibbonGroupPanel1"}
-        Me.RibbonTabPage7 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage7", .Text = "RibbonTabPage7"}
-        Me.RibbonTabPage9 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage9", .Text = "RibbonTabPage9"}
-        Me.RibbonTabPage10 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage10", .Text = "RibbonTabPage10"}
-        Me.RibbonTabPage11 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage11", .Text = "RibbonTabPage11"}
-        Me.RibbonTabPage12 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage12", .Text = "RibbonTabPage12"}
-        Me.RibbonTabPage13 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage13", .Text = "RibbonTabPage13"}
+        Me.RibbonGroupPanel19 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel19", .Text = "Ground surface"}
+        Me.RibbonGroupPanel32 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel32", .Text = "Wall"}
+        Me.RibbonGroupPanel1 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel1", .Text = "Design section"}
+        Me.RibbonTabPage7 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage7", .Text = "Results"}
+        Me.RibbonTabPage9 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage9", .Text = "Loads and supports"}
+        Me.RibbonTabPage10 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage10", .Text = "Conventional"}
+        Me.RibbonTabPage11 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage11", .Text = "Analysis"}
+        Me.RibbonTabPage12 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage12", .Text = "Seismic"}
+        Me.RibbonTabPage13 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage13", .Text = "Non-linear"}
         Me.btnProjectInfo = New Elegant.Ui.Button() With {.Name = "btnProjectInfo", .Text = "ProjectInfo"}
         Me.BTN_MoveModel = New Elegant.Ui.Button() With {.Name = "BTN_MoveModel", .Text = "MoveModel"}
         Me.btnDesignSectionInfo = New Elegant.Ui.Button() With {.Name = "btnDesignSectionInfo", .Text = "DesignSectionInfo"}
         Me.btnEditSection = New Elegant.Ui.Button() With {.Name = "btnEditSection", .Text = "EditSection"}
-        Me.RibbonGroup_ACT = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_ACT", .Text = "ACT"}
-        Me.RibbonGroup7 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup7", .Text = "RibbonGroup7"}
+        Me.RibbonGroup_ACT = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_ACT", .Text = "Activation"}
+        Me.RibbonGroup7 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup7", .Text = "Language"}
         Me.btnDesignSectionView = New Elegant.Ui.Button() With {.Name = "btnDesignSectionView", .Text = "DesignSectionView"}
         Me.btnDesignSectionAdd = New Elegant.Ui.Button() With {.Name = "btnDesignSectionAdd", .Text = "DesignSectionAdd"}
         Me.btnDeleteSection = New Elegant.Ui.Button() With {.Name = "btnDeleteSection", .Text = "DeleteSection"}
-        Me.RibbonGroup8 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup8", .Text = "RibbonGroup8"}
-        Me.RibbonGroup9 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup9", .Text = "RibbonGroup9"}
-        Me.RibbonGroup13 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup13", .Text = "RibbonGroup13"}
+        Me.RibbonGroup8 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup8", .Text = "Supports"}
+        Me.RibbonGroup9 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup9", .Text = "Tests"}
+        Me.RibbonGroup13 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup13", .Text = "Settings"}
         Me.Label18 = New Elegant.Ui.Label() With {.Name = "Label18", .Text = "Label18"}
         Me.btnSettings = New Elegant.Ui.Button() With {.Name = "btnSettings", .Text = "Settings"}
         Me.RBTN_Activate = New Elegant.Ui.Button() With {.Name = "RBTN_Activate", .Text = "Activate"}
         Me.Button1 = New Elegant.Ui.Button() With {.Name = "Button1", .Text = "Button1"}
-        Me.RibbonGroupPanel7 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel7", .Text = "RibbonGroupPanel7"}
-        Me.RibbonGroupPanel17 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel17", .Text = "RibbonGroupPanel17"}
-        Me.RibbonGroup16 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup16", .Text = "RibbonGroup16"}
-        Me.RibbonGroupPanel16 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel16", .Text = "RibbonGroupPanel16"}
-        Me.RibbonGroupPanel18 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel18", .Text = "RibbonGroupPanel18"}
-        Me.RibbonGroupPanel25 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel25", .Text = "RibbonGroupPanel25"}
+        Me.RibbonGroupPanel7 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel7", .Text = "Groundwater"}
+        Me.RibbonGroupPanel17 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel17", .Text = "Piles"}
+        Me.RibbonGroup16 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup16", .Text = "Loads"}
+        Me.RibbonGroupPanel16 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel16", .Text = "Stages"}
+        Me.RibbonGroupPanel18 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel18", .Text = "Non-linear options"}
+        Me.RibbonGroupPanel25 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel25", .Text = "Soils"}
         Me.RBTN_StatisticalSoilParam = New Elegant.Ui.Button() With {.Name = "RBTN_StatisticalSoilParam", .Text = "StatisticalSoilParam"}
         Me.CHK_UseSoilBond = New Elegant.Ui.CheckBox() With {.Name = "CHK_UseSoilBond", .Text = "UseSoilBond"}
-        Me.RibbonGroupPanel_EQ1 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel_EQ1", .Text = "EQ1"}
+        Me.RibbonGroupPanel_EQ1 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel_EQ1", .Text = "Seismic"}
         Me.CHK_UseSeismic = New Elegant.Ui.CheckBox() With {.Name = "CHK_UseSeismic", .Text = "UseSeismic"}
-        Me.RibbonGroupPanel_EQ2 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel_EQ2", .Text = "EQ2"}
-        Me.RibbonGroupPanel_EQ3 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel_EQ3", .Text = "EQ3"}
-        Me.RibbonGroupPanel_EQ4 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel_EQ4", .Text = "EQ4"}
+        Me.RibbonGroupPanel_EQ2 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel_EQ2", .Text = "Seismic accelerations"}
+        Me.RibbonGroupPanel_EQ3 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel_EQ3", .Text = "Seismic options"}
+        Me.RibbonGroupPanel_EQ4 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel_EQ4", .Text = "Seismic method"}
         Me.Label4 = New Elegant.Ui.Label() With {.Name = "Label4", .Text = "Label4"}
         Me.Label7 = New Elegant.Ui.Label() With {.Name = "Label7", .Text = "Label7"}
         Me.Label5 = New Elegant.Ui.Label() With {.Name = "Label5", .Text = "Label5"}
@@ -79,12 +79,12 @@ Partial Class DeepMainElegant
         Me.RTXT_EQ_B = New Elegant.Ui.TextBox() With {.Name = "RTXT_EQ_B"}
         Me.RBTN_EQ_PAR_Water = New Elegant.Ui.DropDown() With {.Name = "RBTN_EQ_PAR_Water", .Text = "EQ PAR Water", .Tag = "EQ PAR Water: "}
         Me.RBTN_EQ_EditParatie = New Elegant.Ui.Button() With {.Name = "RBTN_EQ_EditParatie", .Text = "EQ EditParatie"}
-        Me.RibbonGroup28 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup28", .Text = "RibbonGroup28"}
-        Me.RibbonGroup29 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup29", .Text = "RibbonGroup29"}
-        Me.RibbonGroup30 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup30", .Text = "RibbonGroup30"}
-        Me.RibbonGroupPanel_WallFriction = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel_WallFriction", .Text = "WallFriction"}
-        Me.RibbonGroup_Conventional_Methods = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_Conventional_Methods", .Text = "Conventional Methods"}
-        Me.RibbonGroupPanel24 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel24", .Text = "RibbonGroupPanel24"}
+        Me.RibbonGroup28 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup28", .Text = "Passive pressures"}
+        Me.RibbonGroup29 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup29", .Text = "Design codes"}
+        Me.RibbonGroup30 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup30", .Text = "Analysis"}
+        Me.RibbonGroupPanel_WallFriction = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel_WallFriction", .Text = "Wall friction"}
+        Me.RibbonGroup_Conventional_Methods = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_Conventional_Methods", .Text = "Conventional methods"}
+        Me.RibbonGroupPanel24 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel24", .Text = "Supports and stages"}
         Me.TXT_DeltaZ = New Elegant.Ui.TextBox() With {.Name = "TXT_DeltaZ"}
         Me.LabelDummy6 = New Elegant.Ui.Label() With {.Name = "LabelDummy6", .Text = "LabelDummy6"}
         Me.Label10 = New Elegant.Ui.Label() With {.Name = "Label10", .Text = "Label10"}
@@ -102,58 +102,58 @@ Partial Class DeepMainElegant
         Me.RibbonDrop_SupportModel = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_SupportModel", .Text = "SupportModel", .Tag = "SupportModel: "}
         Me.RibbonDropDown_Cantilever = New Elegant.Ui.DropDown() With {.Name = "RibbonDropDown_Cantilever", .Text = "Down Cantilever", .Tag = "Down Cantilever: "}
         Me.RBTN_StageMethods = New Elegant.Ui.Button() With {.Name = "RBTN_StageMethods", .Text = "StageMethods"}
-        Me.RibbonGroup_Results_Stability = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_Results_Stability", .Text = "Results Stability"}
+        Me.RibbonGroup_Results_Stability = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_Results_Stability", .Text = "Stability"}
         Me.RBTN_Results_WallFS = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_WallFS", .Text = "Results WallFS"}
         Me.RBTN_Results_Global = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Global", .Text = "Results Global"}
         Me.RBTN_Results_GlobalContours = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_GlobalContours", .Text = "Results GlobalContours"}
         Me.RBTN_Results_GlobalSlices = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_GlobalSlices", .Text = "Results GlobalSlices"}
-        Me.RBTN_Results_Moment = New Elegant.Ui.RibbonGroup() With {.Name = "RBTN_Results_Moment", .Text = "Results Moment"}
+        Me.RBTN_Results_Moment = New Elegant.Ui.RibbonGroup() With {.Name = "RBTN_Results_Moment", .Text = "Wall results"}
         Me.RBTN_Results_WallM = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_WallM", .Text = "Results WallM"}
         Me.RBTN_Results_Shear = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Shear", .Text = "Results Shear"}
         Me.RBTN_Results_Displacement = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Displacement", .Text = "Results Displacement"}
         Me.RBTN_Results_SupportR = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_SupportR", .Text = "Results SupportR"}
-        Me.RibbonGroup36 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup36", .Text = "RibbonGroup36"}
+        Me.RibbonGroup36 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup36", .Text = "Pressures"}
         Me.RBTN_Results_Sht_Wall = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Sht_Wall", .Text = "Results Sht Wall"}
         Me.RBTN_Results_Svt_Wall = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Svt_Wall", .Text = "Results Svt Wall"}
         Me.RBTN_Results_Sve_Wall = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Sve_Wall", .Text = "Results Sve Wall"}
         Me.RBTN_Results_q = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_q", .Text = "Results q"}
         Me.RBTN_Results_EQ = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_EQ", .Text = "Results EQ"}
         Me.RBTN_Results_Uwall = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Uwall", .Text = "Results Uwall"}
-        Me.RibbonGroup_Results_SoilMass = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_Results_SoilMass", .Text = "Results SoilMass"}
+        Me.RibbonGroup_Results_SoilMass = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_Results_SoilMass", .Text = "Soil mass"}
         Me.RBTN_Results_Ucontours = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Ucontours", .Text = "Results Ucontours"}
         Me.RBTN_Results_Whead = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Whead", .Text = "Results Whead"}
         Me.RBTN_Results_WaterGrid = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_WaterGrid", .Text = "Results WaterGrid"}
         Me.RBTN_Results_UpliftFS = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_UpliftFS", .Text = "Results UpliftFS"}
         Me.RBTN_Results_SVTcontours = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_SVTcontours", .Text = "Results SVTcontours"}
         Me.RBTN_Results_SveContours = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_SveContours", .Text = "Results SveContours"}
-        Me.RibbonGroup38 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup38", .Text = "RibbonGroup38"}
+        Me.RibbonGroup38 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup38", .Text = "Envelope"}
         Me.RBTN_Results_ShowMinMax = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_ShowMinMax", .Text = "Results ShowMinMax"}
         Me.RBTN_Results_Envelope = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Envelope", .Text = "Results Envelope"}
-        Me.RibbonGroup44 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup44", .Text = "RibbonGroup44"}
-        Me.RibbonGroup45 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup45", .Text = "RibbonGroup45"}
+        Me.RibbonGroup44 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup44", .Text = "Calculate"}
+        Me.RibbonGroup45 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup45", .Text = "Summary"}
         Me.RBTN_ShowWarnings = New Elegant.Ui.Button() With {.Name = "RBTN_ShowWarnings", .Text = "ShowWarnings"}
         Me.RBTN_ShowSummaryALL = New Elegant.Ui.Button() With {.Name = "RBTN_ShowSummaryALL", .Text = "ShowSummaryALL"}
         Me.RBTN_ShowSummary = New Elegant.Ui.Button() With {.Name = "RBTN_ShowSummary", .Text = "ShowSummary"}
-        Me.RibbonGroup46 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup46", .Text = "RibbonGroup46"}
+        Me.RibbonGroup46 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup46", .Text = "Print"}
         Me.RBTN_Print_Screen = New Elegant.Ui.Button() With {.Name = "RBTN_Print_Screen", .Text = "Print Screen"}
-        Me.RibbonGroupBefRawData = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupBefRawData", .Text = "BefRawData"}
+        Me.RibbonGroupBefRawData = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupBefRawData", .Text = "Non-linear files"}
         Me.RBTN_PAR_ShowInput = New Elegant.Ui.Button() With {.Name = "RBTN_PAR_ShowInput", .Text = "PAR ShowInput"}
         Me.RBTN_PAR_ShowOutput = New Elegant.Ui.Button() With {.Name = "RBTN_PAR_ShowOutput", .Text = "PAR ShowOutput"}
         Me.RBTN_PAR_ShowXYE = New Elegant.Ui.Button() With {.Name = "RBTN_PAR_ShowXYE", .Text = "PAR ShowXYE"}
         Me.CHK_Paratie_CopyToDirectory = New Elegant.Ui.CheckBox() With {.Name = "CHK_Paratie_CopyToDirectory", .Text = "Paratie CopyToDirectory"}
-        Me.RibbonGroup_Conventional_WallEmbed = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_Conventional_WallEmbed", .Text = "Conventional WallEmbed"}
-        Me.RibbonGroup_Paratie_Zcut = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_Paratie_Zcut", .Text = "Paratie Zcut"}
-        Me.RibbonGroup_Conventional_Basal = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_Conventional_Basal", .Text = "Conventional Basal"}
-        Me.RibbonGroup53 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup53", .Text = "RibbonGroup53"}
+        Me.RibbonGroup_Conventional_WallEmbed = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_Conventional_WallEmbed", .Text = "Wall embedment"}
+        Me.RibbonGroup_Paratie_Zcut = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_Paratie_Zcut", .Text = "Cut-off depth"}
+        Me.RibbonGroup_Conventional_Basal = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_Conventional_Basal", .Text = "Basal stability"}
+        Me.RibbonGroup53 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup53", .Text = "Wall friction angles"}
         Me.CHK_UseZcut = New Elegant.Ui.CheckBox() With {.Name = "CHK_UseZcut", .Text = "UseZcut"}
         Me.TXT_Zcut = New Elegant.Ui.TextBox() With {.Name = "TXT_Zcut"}
-        Me.RibbonGroup54 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup54", .Text = "RibbonGroup54"}
-        Me.RibbonGroup55 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup55", .Text = "RibbonGroup55"}
-        Me.RibbonGroup56 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup56", .Text = "RibbonGroup56"}
-        Me.RibbonGroup_Conventional_OptimizeToe = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_Conventional_OptimizeToe", .Text = "Conventional OptimizeToe"}
-        Me.RibbonGroup58 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup58", .Text = "RibbonGroup58"}
-        Me.RibbonGroup59 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup59", .Text = "RibbonGroup59"}
-        Me.RibbonGroup60 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup60", .Text = "RibbonGroup60"}
+        Me.RibbonGroup54 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup54", .Text = "Design sections"}
+        Me.RibbonGroup55 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup55", .Text = "FEM"}
+        Me.RibbonGroup56 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup56", .Text = "Active and passive wedges"}
+        Me.RibbonGroup_Conventional_OptimizeToe = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_Conventional_OptimizeToe", .Text = "Toe design"}
+        Me.RibbonGroup58 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup58", .Text = "Schedule"}
+        Me.RibbonGroup59 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup59", .Text = "Drilling (HDD)"}
+        Me.RibbonGroup60 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup60", .Text = "Structural codes"}
         Me.RibbonDrop_SteelCode_Allow = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_SteelCode_Allow", .Text = "SteelCode Allow", .Tag = "SteelCode Allow: "}
         Me.RDROP_STR_Standard = New Elegant.Ui.DropDown() With {.Name = "RDROP_STR_Standard", .Text = "RDROP STR Standard", .Tag = "RDROP STR Standard: "}
         Me.RBTN_CONC_Code = New Elegant.Ui.DropDown() With {.Name = "RBTN_CONC_Code", .Text = "CONC Code", .Tag = "CONC Code: "}
@@ -166,30 +166,30 @@ Partial Class DeepMainElegant
         Me.CHK_Toe_AutoDesign = New Elegant.Ui.CheckBox() With {.Name = "CHK_Toe_AutoDesign", .Text = "Toe AutoDesign"}
         Me.TXT_ToeMinFS = New Elegant.Ui.TextBox() With {.Name = "TXT_ToeMinFS"}
         Me.RTXT_TOE_DL = New Elegant.Ui.TextBox() With {.Name = "RTXT_TOE_DL"}
-        Me.RibbonGroup61 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup61", .Text = "RibbonGroup61"}
+        Me.RibbonGroup61 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup61", .Text = "Grid and snap"}
         Me.btnGRID = New Elegant.Ui.ToggleButton() With {.Name = "btnGRID", .Text = "GRID"}
         Me.btnAxesOnOff = New Elegant.Ui.ToggleButton() With {.Name = "btnAxesOnOff", .Text = "AxesOnOff"}
         Me.btnSNAP = New Elegant.Ui.ToggleButton() With {.Name = "btnSNAP", .Text = "SNAP"}
         Me.btnSnapOption = New Elegant.Ui.Button() With {.Name = "btnSnapOption", .Text = "SnapOption"}
-        Me.RibbonGroup62 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup62", .Text = "RibbonGroup62"}
+        Me.RibbonGroup62 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup62", .Text = "Tools"}
         Me.ToolBarButton45N = New Elegant.Ui.Button() With {.Name = "ToolBarButton45N", .Text = "BarButton45N"}
         Me.ToolBarButton46N = New Elegant.Ui.Button() With {.Name = "ToolBarButton46N", .Text = "BarButton46N"}
         Me.ToolBarButton47N = New Elegant.Ui.ToggleButton() With {.Name = "ToolBarButton47N", .Text = "BarButton47N"}
         Me.ToolBarButton48N = New Elegant.Ui.Button() With {.Name = "ToolBarButton48N", .Text = "BarButton48N"}
-        Me.RibbonGroup63 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup63", .Text = "RibbonGroup63"}
+        Me.RibbonGroup63 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup63", .Text = "Show"}
         Me.ToolBarButton45NN = New Elegant.Ui.ToggleButton() With {.Name = "ToolBarButton45NN", .Text = "BarButton45NN"}
         Me.ToolBarButton46NN = New Elegant.Ui.ToggleButton() With {.Name = "ToolBarButton46NN", .Text = "BarButton46NN"}
         Me.ToolBarButton47NN = New Elegant.Ui.ToggleButton() With {.Name = "ToolBarButton47NN", .Text = "BarButton47NN"}
         Me.TLB_ShowAssumptions = New Elegant.Ui.ToggleButton() With {.Name = "TLB_ShowAssumptions", .Text = "TLB ShowAssumptions"}
         Me.TLB_ShowKaKp = New Elegant.Ui.ToggleButton() With {.Name = "TLB_ShowKaKp", .Text = "TLB ShowKaKp"}
-        Me.RibbonGroup64 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup64", .Text = "RibbonGroup64"}
+        Me.RibbonGroup64 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup64", .Text = "View"}
         Me.TLSTR_TopView = New Elegant.Ui.Button() With {.Name = "TLSTR_TopView", .Text = "TLSTR TopView"}
         Me.TLSTR_2Dplan = New Elegant.Ui.Button() With {.Name = "TLSTR_2Dplan", .Text = "TLSTR 2Dplan"}
         Me.TLSTR_3D = New Elegant.Ui.Button() With {.Name = "TLSTR_3D", .Text = "TLSTR 3D"}
-        Me.RibbonGroup65 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup65", .Text = "RibbonGroup65"}
+        Me.RibbonGroup65 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup65", .Text = "Draw to graphics"}
         Me.Label19 = New Elegant.Ui.Label() With {.Name = "Label19", .Text = "Label19"}
         Me.CBX_DrawItemToGraphics = New Elegant.Ui.ComboBox() With {.Name = "CBX_DrawItemToGraphics"}
-        Me.RibbonGroup66 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup66", .Text = "RibbonGroup66"}
+        Me.RibbonGroup66 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup66", .Text = "Cost"}
         Me.MNU_Gen3D = New Elegant.Ui.Button() With {.Name = "MNU_Gen3D", .Text = "Gen3D"}
         Me.RBTN_CostOptions = New Elegant.Ui.Button() With {.Name = "RBTN_CostOptions", .Text = "CostOptions"}
         Me.CHK_Cost_Calc = New Elegant.Ui.CheckBox() With {.Name = "CHK_Cost_Calc", .Text = "Cost Calc"}
@@ -405,7 +405,7 @@ Partial Class DeepMainElegant
         Me.RTB_AutoToEL = New Elegant.Ui.Button() With {.Name = "RTB_AutoToEL", .Text = "RTB AutoToEL"}
         Me.LAB_L2 = New Elegant.Ui.Label() With {.Name = "LAB_L2", .Text = "L2"}
         Me.LAB_L5 = New Elegant.Ui.Label() With {.Name = "LAB_L5", .Text = "L5"}
-        Me.RibbonGroupPanel46 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel46", .Text = "RibbonGroupPanel46"}
+        Me.RibbonGroupPanel46 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel46", .Text = "Cost results"}
         Me.RBTN_Results_Cost = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Cost", .Text = "Results Cost"}
         Me.RBTN_Results_Time = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Time", .Text = "Results Time"}
         Me.RBTN_Results_Tables = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Tables", .Text = "Results Tables"}
@@ -422,7 +422,7 @@ Partial Class DeepMainElegant
         Me.LAB_CenterEL = New Elegant.Ui.Label() With {.Name = "LAB_CenterEL", .Text = "CenterEL"}
         Me.Label8 = New Elegant.Ui.Label() With {.Name = "Label8", .Text = "Label8"}
         Me.RBTN_Results_Settlement = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Settlement", .Text = "Results Settlement"}
-        Me.RibbonGroup1 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup1", .Text = "RibbonGroup1"}
+        Me.RibbonGroup1 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup1", .Text = "Display"}
         Me.RDROP_Legend = New Elegant.Ui.DropDown() With {.Name = "RDROP_Legend", .Text = "RDROP Legend"}
         Me.MNU_DIS_MOM_SHEAR = New Elegant.Ui.DropDown() With {.Name = "MNU_DIS_MOM_SHEAR", .Text = "DIS MOM SHEAR"}
         Me.MNU_DIS_PRESSURES = New Elegant.Ui.DropDown() With {.Name = "MNU_DIS_PRESSURES", .Text = "DIS PRESSURES"}
@@ -469,7 +469,7 @@ Partial Class DeepMainElegant
         Me.RBTM_EQ_PAR_Auto = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_PAR_Auto", .Text = "EQ PAR Auto"}
         Me.ColumnHeader1 = New System.Windows.Forms.ColumnHeader() With {.Name = "ColumnHeader1"}
         Me.BTN_CloseProgram = New Elegant.Ui.Button() With {.Name = "BTN_CloseProgram", .Text = "CloseProgram"}
-        Me.RibbonGroup6 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup6", .Text = "RibbonGroup6"}
+        Me.RibbonGroup6 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup6", .Text = "Wall checks"}
         Me.BTN_WhatIsNew = New Elegant.Ui.Button() With {.Name = "BTN_WhatIsNew", .Text = "WhatIsNew"}
         Me.ProgressBar1 = New System.Windows.Forms.ProgressBar() With {.Name = "ProgressBar1", .Location = New System.Drawing.Point(3, 55)}
         Me.recentDocumentControl = New Elegant.Ui.RecentDocumentsControl() With {.Name = "recentDocumentControl"}
@@ -478,15 +478,15 @@ Partial Class DeepMainElegant
         Me.BTN_DoNotPerformWallSTR = New Elegant.Ui.ToggleButton() With {.Name = "BTN_DoNotPerformWallSTR", .Text = "DoNotPerformWallSTR"}
         Me.Separator34 = New Elegant.Ui.Separator() With {.Name = "Separator34"}
         Me.BTN_HighSeismicCriteria = New Elegant.Ui.ToggleButton() With {.Name = "BTN_HighSeismicCriteria", .Text = "HighSeismicCriteria"}
-        Me.RGROUP_PARATIE_FS = New Elegant.Ui.RibbonGroup() With {.Name = "RGROUP_PARATIE_FS", .Text = "RGROUP PARATIE FS"}
+        Me.RGROUP_PARATIE_FS = New Elegant.Ui.RibbonGroup() With {.Name = "RGROUP_PARATIE_FS", .Text = "Safety factors"}
         Me.CHK_UseParatieConventionalFS = New Elegant.Ui.CheckBox() With {.Name = "CHK_UseParatieConventionalFS", .Text = "UseParatieConventionalFS"}
         Me.BTN_recentFiles = New Elegant.Ui.DropDown() With {.Name = "BTN_recentFiles", .Text = "recentFiles"}
         Me.RecentFilesPopup = New Elegant.Ui.ApplicationMenuRightPanePopupMenu()
         Me.BTN_OpenHelpManual = New Elegant.Ui.Button() With {.Name = "BTN_OpenHelpManual", .Text = "OpenHelpManual"}
-        Me.RibbonGroup14 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup14", .Text = "RibbonGroup14"}
+        Me.RibbonGroup14 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup14", .Text = "Comments"}
         Me.Button2 = New Elegant.Ui.Button() With {.Name = "Button2", .Text = "Button2"}
         Me.Button3 = New Elegant.Ui.Button() With {.Name = "Button3", .Text = "Button3"}
-        Me.GROUP_Cracking = New Elegant.Ui.RibbonGroup() With {.Name = "GROUP_Cracking", .Text = "GROUP Cracking"}
+        Me.GROUP_Cracking = New Elegant.Ui.RibbonGroup() With {.Name = "GROUP_Cracking", .Text = "Cracking"}
         Me.CHK_UseLongTerm = New Elegant.Ui.CheckBox() With {.Name = "CHK_UseLongTerm", .Text = "UseLongTerm"}
         Me.TXT_CrackLongTerm = New Elegant.Ui.TextBox() With {.Name = "TXT_CrackLongTerm"}
         Me.TXT_CrackShortTerm = New Elegant.Ui.TextBox() With {.Name = "TXT_CrackShortTerm"}
@@ -501,7 +501,7 @@ Partial Class DeepMainElegant
         Me.TOG_KpC2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_KpC2", .Text = "KpC2"}
         Me.BTN_OpenDocsWeb = New Elegant.Ui.Button() With {.Name = "BTN_OpenDocsWeb", .Text = "OpenDocsWeb"}
         Me.BTN_VisitGeologismiki = New Elegant.Ui.Button() With {.Name = "BTN_VisitGeologismiki", .Text = "VisitGeologismiki"}
-        Me.RibbonGroup15 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup15", .Text = "RibbonGroup15"}
+        Me.RibbonGroup15 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup15", .Text = "Examples and manuals"}
         Me.BTN_OpenExamplesClassic = New Elegant.Ui.Button() With {.Name = "BTN_OpenExamplesClassic", .Text = "OpenExamplesClassic"}
         Me.BTN_OpenExamplesNL = New Elegant.Ui.Button() With {.Name = "BTN_OpenExamplesNL", .Text = "OpenExamplesNL"}
         Me.ButtonGroup11 = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroup11"}
@@ -509,10 +509,10 @@ Partial Class DeepMainElegant
         Me.LAB_CommentsParatie = New Elegant.Ui.Label() With {.Name = "LAB_CommentsParatie", .Text = "CommentsParatie"}
         Me.BTN_OpenTheoryMan = New Elegant.Ui.Button() With {.Name = "BTN_OpenTheoryMan", .Text = "OpenTheoryMan"}
         Me.RibbonTabPageOptimize = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPageOptimize", .Text = "Optimize"}
-        Me.RibbonGroup17 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup17", .Text = "RibbonGroup17"}
+        Me.RibbonGroup17 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup17", .Text = "Support design"}
         Me.BTN_DES_Support = New Elegant.Ui.ToggleButton() With {.Name = "BTN_DES_Support", .Text = "DES Support"}
         Me.Tool_DES_Support = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_DES_Support", .Text = "DES Support"}
-        Me.RibbonGroup18 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup18", .Text = "RibbonGroup18"}
+        Me.RibbonGroup18 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup18", .Text = "Redesign"}
         Me.BTN_Redesign_Options = New Elegant.Ui.Button() With {.Name = "BTN_Redesign_Options", .Text = "Redesign Options"}
         Me.BTN_WedgeOptions = New Elegant.Ui.Button() With {.Name = "BTN_WedgeOptions", .Text = "WedgeOptions"}
         Me.BTN_CustomLayers = New Elegant.Ui.SplitButton() With {.Name = "BTN_CustomLayers", .Text = "CustomLayers"}
@@ -531,12 +531,12 @@ Partial Class DeepMainElegant
         Me.TOG_SlopeShowSliceVals = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SlopeShowSliceVals", .Text = "SlopeShowSliceVals"}
         Me.TOG_SlopeShowInterslice = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SlopeShowInterslice", .Text = "SlopeShowInterslice"}
         Me.TOG_SlopeShowCoord = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SlopeShowCoord", .Text = "SlopeShowCoord"}
-        Me.Group_GEO_OPT = New Elegant.Ui.RibbonGroup() With {.Name = "Group_GEO_OPT", .Text = "Group GEO OPT"}
+        Me.Group_GEO_OPT = New Elegant.Ui.RibbonGroup() With {.Name = "Group_GEO_OPT", .Text = "Geotechnical design"}
         Me.TOG_AutoDes_GEO_TB = New Elegant.Ui.ToggleButton() With {.Name = "TOG_AutoDes_GEO_TB", .Text = "AutoDes GEO TB"}
         Me.TOG_AutoDesignWall = New Elegant.Ui.ToggleButton() With {.Name = "TOG_AutoDesignWall", .Text = "AutoDesignWall"}
-        Me.RibbonGroup19 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup19", .Text = "RibbonGroup19"}
+        Me.RibbonGroup19 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup19", .Text = "Optimize"}
         Me.RibbonSlope = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonSlope", .Text = "Slope"}
-        Me.RibbonGroup48 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup48", .Text = "RibbonGroup48"}
+        Me.RibbonGroup48 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup48", .Text = "Slope stability"}
         Me.ButtonGroup10 = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroup10"}
         Me.CHK_Slope_Use = New Elegant.Ui.CheckBox() With {.Name = "CHK_Slope_Use", .Text = "Slope Use"}
         Me.LabelPerformGlobalStability = New Elegant.Ui.Label() With {.Name = "LabelPerformGlobalStability", .Text = "LabelPerformGlobalStability"}
@@ -576,10 +576,10 @@ Partial Class DeepMainElegant
         Me.BTN_SLP_RAD_SINGLE = New Elegant.Ui.Button() With {.Name = "BTN_SLP_RAD_SINGLE", .Text = "SLP RAD SINGLE"}
         Me.BTN_SLP_RAD_2P = New Elegant.Ui.Button() With {.Name = "BTN_SLP_RAD_2P", .Text = "SLP RAD 2P"}
         Me.BTN_SLP_RAD_2VAL = New Elegant.Ui.Button() With {.Name = "BTN_SLP_RAD_2VAL", .Text = "SLP RAD 2VAL"}
-        Me.Ribbon_SLP_Draw = New Elegant.Ui.RibbonGroup() With {.Name = "Ribbon_SLP_Draw", .Text = "SLP Draw"}
+        Me.Ribbon_SLP_Draw = New Elegant.Ui.RibbonGroup() With {.Name = "Ribbon_SLP_Draw", .Text = "Slip surfaces"}
         Me.BTN_SLP_SUR_BLOCK = New Elegant.Ui.Button() With {.Name = "BTN_SLP_SUR_BLOCK", .Text = "SLP SUR BLOCK"}
-        Me.RibbonGroup20 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup20", .Text = "RibbonGroup20"}
-        Me.Ribbon_SlopeCode = New Elegant.Ui.RibbonGroup() With {.Name = "Ribbon_SlopeCode", .Text = "SlopeCode"}
+        Me.RibbonGroup20 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup20", .Text = "Slope display"}
+        Me.Ribbon_SlopeCode = New Elegant.Ui.RibbonGroup() With {.Name = "Ribbon_SlopeCode", .Text = "Slope code"}
         Me.Panel11 = New Elegant.Ui.Panel() With {.Name = "Panel11"}
         Me.LAB_SlopeCode = New Elegant.Ui.Label() With {.Name = "LAB_SlopeCode", .Text = "SlopeCode"}
         Me.ButtonGroup12 = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroup12"}
@@ -591,7 +591,7 @@ Partial Class DeepMainElegant
         Me.BTN_SCODES_GEN_EUR07 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_EUR07", .Text = "SCODES GEN EUR07"}
         Me.Separator22 = New Elegant.Ui.Separator() With {.Name = "Separator22"}
         Me.BTN_SCODES_GEN_DM08 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_DM08", .Text = "SCODES GEN DM08"}
-        Me.RibbonGroup21 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup21", .Text = "RibbonGroup21"}
+        Me.RibbonGroup21 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup21", .Text = "Soil nails"}
         Me.PopupMenu39 = New Elegant.Ui.PopupMenu()
         Me.BTN_NailsIncludeShear = New Elegant.Ui.Button() With {.Name = "BTN_NailsIncludeShear", .Text = "NailsIncludeShear"}
         Me.BTN_NailsIgnoreShear = New Elegant.Ui.Button() With {.Name = "BTN_NailsIgnoreShear", .Text = "NailsIgnoreShear"}
@@ -608,14 +608,14 @@ Partial Class DeepMainElegant
         Me.BTN_NailsDeactivate = New Elegant.Ui.Button() With {.Name = "BTN_NailsDeactivate", .Text = "NailsDeactivate"}
         Me.Separator49 = New Elegant.Ui.Separator() With {.Name = "Separator49"}
         Me.BTN_NailsErase = New Elegant.Ui.Button() With {.Name = "BTN_NailsErase", .Text = "NailsErase"}
-        Me.RibbonGroup22 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup22", .Text = "RibbonGroup22"}
+        Me.RibbonGroup22 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup22", .Text = "Import"}
         Me.BTN_ImportDXF = New Elegant.Ui.SplitButton() With {.Name = "BTN_ImportDXF", .Text = "ImportDXF"}
         Me.BTN_CPT = New Elegant.Ui.SplitButton() With {.Name = "BTN_CPT", .Text = "CPT"}
         Me.PopupMenu40 = New Elegant.Ui.PopupMenu()
         Me.BTN_ImportGeologismiki = New Elegant.Ui.Button() With {.Name = "BTN_ImportGeologismiki", .Text = "ImportGeologismiki"}
         Me.BTN_ExtractCPTtoBorings = New Elegant.Ui.Button() With {.Name = "BTN_ExtractCPTtoBorings", .Text = "ExtractCPTtoBorings"}
         Me.Button4 = New Elegant.Ui.Button() With {.Name = "Button4", .Text = "Button4"}
-        Me.RibbonGroup23 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup23", .Text = "RibbonGroup23"}
+        Me.RibbonGroup23 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup23", .Text = "Save and open"}
         Me.DropSave = New Elegant.Ui.DropDown() With {.Name = "DropSave", .Text = "DropSave"}
         Me.PopupMenu41 = New Elegant.Ui.PopupMenu()
         Me.DropOpen = New Elegant.Ui.DropDown() With {.Name = "DropOpen", .Text = "DropOpen"}
@@ -628,7 +628,7 @@ Partial Class DeepMainElegant
         Me.TOG_UseActualKaKPinParatie = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UseActualKaKPinParatie", .Text = "UseActualKaKPinParatie"}
         Me.Separator51 = New Elegant.Ui.Separator() With {.Name = "Separator51"}
         Me.TOG_AllowSlaveTension = New Elegant.Ui.ToggleButton() With {.Name = "TOG_AllowSlaveTension", .Text = "AllowSlaveTension"}
-        Me.Ribbon_SlopeCalculate = New Elegant.Ui.RibbonGroup() With {.Name = "Ribbon_SlopeCalculate", .Text = "SlopeCalculate"}
+        Me.Ribbon_SlopeCalculate = New Elegant.Ui.RibbonGroup() With {.Name = "Ribbon_SlopeCalculate", .Text = "Calculate slope"}
         Me.BTN_SlopeCalculate = New Elegant.Ui.Button() With {.Name = "BTN_SlopeCalculate", .Text = "SlopeCalculate"}
         Me.Separator52 = New Elegant.Ui.Separator() With {.Name = "Separator52"}
         Me.btnWater = New Elegant.Ui.SplitButton() With {.Name = "btnWater", .Text = "Water"}
@@ -653,7 +653,7 @@ Partial Class DeepMainElegant
         Me.Separator57 = New Elegant.Ui.Separator() With {.Name = "Separator57"}
         Me.TOG_CustomResultAxisPos = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CustomResultAxisPos", .Text = "CustomResultAxisPos"}
         Me.NUM_ResultAxesZ = New Elegant.Ui.NumericUpDown() With {.Name = "NUM_ResultAxesZ"}
-        Me.Ribbon_Scracth = New Elegant.Ui.RibbonGroup() With {.Name = "Ribbon_Scracth", .Text = "Scracth"}
+        Me.Ribbon_Scracth = New Elegant.Ui.RibbonGroup() With {.Name = "Ribbon_Scracth", .Text = "Scratch"}
         Me.BTN_OpenScratch = New Elegant.Ui.Button() With {.Name = "BTN_OpenScratch", .Text = "OpenScratch"}
         Me.Separator58 = New Elegant.Ui.Separator() With {.Name = "Separator58"}
         Me.BTN_SCODES_GEN_XP94 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_XP94", .Text = "SCODES GEN XP94"}
@@ -680,15 +680,15 @@ Partial Class DeepMainElegant
         Me.ColumnHeader2 = New System.Windows.Forms.ColumnHeader() With {.Name = "ColumnHeader2"}
         Me.ColumnHeader3 = New System.Windows.Forms.ColumnHeader() With {.Name = "ColumnHeader3"}
         Me.ColumnHeader4 = New System.Windows.Forms.ColumnHeader() With {.Name = "ColumnHeader4"}
-        Me.RibbonGroup24 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup24", .Text = "RibbonGroup24"}
+        Me.RibbonGroup24 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup24", .Text = "Slurry trench"}
         Me.SPLT_Trench = New Elegant.Ui.SplitButton() With {.Name = "SPLT_Trench", .Text = "Trench"}
         Me.BTN_AnalyzeTrench = New Elegant.Ui.Button() With {.Name = "BTN_AnalyzeTrench", .Text = "AnalyzeTrench"}
         Me.PopupMenu45 = New Elegant.Ui.PopupMenu()
         Me.BTN_TrenchResults = New Elegant.Ui.Button() With {.Name = "BTN_TrenchResults", .Text = "TrenchResults"}
         Me.BTN_Trench_TableResults = New Elegant.Ui.Button() With {.Name = "BTN_Trench_TableResults", .Text = "Trench TableResults"}
         Me.BTN_SaveAsVersion2011_1 = New Elegant.Ui.Button() With {.Name = "BTN_SaveAsVersion2011_1", .Text = "SaveAsVersion2011 1"}
-        Me.RibbonTabPageMSE = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPageMSE", .Text = "MSE"}
-        Me.RibbonGroup25 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup25", .Text = "RibbonGroup25"}
+        Me.RibbonTabPageMSE = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPageMSE", .Text = "MSE walls"}
+        Me.RibbonGroup25 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup25", .Text = "Soil reinforcement"}
         Me.SplitButton1 = New Elegant.Ui.SplitButton() With {.Name = "SplitButton1", .Text = "SplitButton1"}
         Me.TOG_Draw_SoilReinforcement = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Draw_SoilReinforcement", .Text = "Draw SoilReinforcement"}
         Me.TOG_DrawSoilReinforcementGroup = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawSoilReinforcementGroup", .Text = "DrawSoilReinforcementGroup"}
@@ -696,13 +696,13 @@ Partial Class DeepMainElegant
         Me.PopupMenu47 = New Elegant.Ui.PopupMenu()
         Me.BTN_SoilR_PositionOnSurface = New Elegant.Ui.Button() With {.Name = "BTN_SoilR_PositionOnSurface", .Text = "SoilR PositionOnSurface"}
         Me.BTN_SoilR_EraseAll = New Elegant.Ui.Button() With {.Name = "BTN_SoilR_EraseAll", .Text = "SoilR EraseAll"}
-        Me.RibbonGroupMSE = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupMSE", .Text = "MSE"}
+        Me.RibbonGroupMSE = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupMSE", .Text = "MSE walls"}
         Me.Tog_AddMSE = New Elegant.Ui.ToggleButton() With {.Name = "Tog_AddMSE", .Text = "AddMSE"}
         Me.SPLT_MSE_Options = New Elegant.Ui.SplitButton() With {.Name = "SPLT_MSE_Options", .Text = "MSE Options"}
         Me.PopupMenu48 = New Elegant.Ui.PopupMenu()
         Me.BTN_EraseMSEwalls = New Elegant.Ui.Button() With {.Name = "BTN_EraseMSEwalls", .Text = "EraseMSEwalls"}
         Me.BTN_Tutorials = New Elegant.Ui.Button() With {.Name = "BTN_Tutorials", .Text = "Tutorials"}
-        Me.GRB_BatchOptions = New Elegant.Ui.RibbonGroup() With {.Name = "GRB_BatchOptions", .Text = "BatchOptions"}
+        Me.GRB_BatchOptions = New Elegant.Ui.RibbonGroup() With {.Name = "GRB_BatchOptions", .Text = "Batch tests"}
         Me.BTN_PerformBatchTesting = New Elegant.Ui.Button() With {.Name = "BTN_PerformBatchTesting", .Text = "PerformBatchTesting"}
         Me.BTN_CompareBatchFiles = New Elegant.Ui.Button() With {.Name = "BTN_CompareBatchFiles", .Text = "CompareBatchFiles"}
         Me.Separator63 = New Elegant.Ui.Separator() With {.Name = "Separator63"}
@@ -869,7 +869,7 @@ Partial Class DeepMainElegant
         Me.BTN_LEM_SIMPLE_SPAN_NEG = New Elegant.Ui.Button() With {.Name = "BTN_LEM_SIMPLE_SPAN_NEG", .Text = "LEM SIMPLE SPAN NEG"}
         Me.BTN_WALL_NEG_MOMENT = New Elegant.Ui.Button() With {.Name = "BTN_WALL_NEG_MOMENT", .Text = "WALL NEG MOMENT"}
         Me.RBTM_Drive_AdaptiveApparent = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_AdaptiveApparent", .Text = "Drive AdaptiveApparent"}
-        Me.RibbonGroup26 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup26", .Text = "RibbonGroup26"}
+        Me.RibbonGroup26 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup26", .Text = "Copy to folder"}
         Me.Separator86 = New Elegant.Ui.Separator() With {.Name = "Separator86"}
         Me.Separator87 = New Elegant.Ui.Separator() With {.Name = "Separator87"}
         Me.BTN_IgnorePassiveOverDepth = New Elegant.Ui.Button() With {.Name = "BTN_IgnorePassiveOverDepth", .Text = "IgnorePassiveOverDepth"}
@@ -993,15 +993,15 @@ Partial Class DeepMainElegant
         Me.Panel16 = New Elegant.Ui.Panel() With {.Name = "Panel16"}
         Me.Panel17 = New Elegant.Ui.Panel() With {.Name = "Panel17"}
         Me.RibbonContextualTabGroup1 = New Elegant.Ui.RibbonContextualTabGroup()
-        Me.RibbonGroupFEM = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupFEM", .Text = "FEM"}
+        Me.RibbonGroupFEM = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupFEM", .Text = "FEM results"}
         Me.TOG_FEM_Uwater = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_Uwater", .Text = "FEM Uwater"}
         Me.TOG_FEM_WaterH = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_WaterH", .Text = "FEM WaterH"}
         Me.TOG_FEM_SVT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_SVT", .Text = "FEM SVT"}
         Me.TOG_FEM_SVE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_SVE", .Text = "FEM SVE"}
         Me.TOG_FEM_MESH = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_MESH", .Text = "FEM MESH"}
-        Me.RibbonTabPage3 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage3", .Text = "RibbonTabPage3"}
-        Me.RibbonTabPage4 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage4", .Text = "RibbonTabPage4"}
-        Me.RibbonTabPage8 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage8", .Text = "RibbonTabPage8"}
+        Me.RibbonTabPage3 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage3", .Text = "Reports and view"}
+        Me.RibbonTabPage4 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage4", .Text = "Cost and schedule"}
+        Me.RibbonTabPage8 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage8", .Text = "Result views"}
         Me.TOG_FEM_ShE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_ShE", .Text = "FEM ShE"}
         Me.TOG_FEM_SHEAR = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_SHEAR", .Text = "FEM SHEAR"}
         Me.TOG_FEM_DX = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_DX", .Text = "FEM DX"}
@@ -1205,11 +1205,11 @@ Partial Class DeepMainElegant
         Me.BTN_GenerateEndPlatesStruts = New Elegant.Ui.Button() With {.Name = "BTN_GenerateEndPlatesStruts", .Text = "GenerateEndPlatesStruts"}
         Me.btn_save_xml = New Elegant.Ui.Button() With {.Name = "btn_save_xml", .Text = "save xml"}
         Me.btnTestXMLopen = New Elegant.Ui.Button() With {.Name = "btnTestXMLopen", .Text = "TestXMLopen"}
-        Me.TabSensitivity = New Elegant.Ui.RibbonTabPage() With {.Name = "TabSensitivity", .Text = "TabSensitivity"}
-        Me.RibbonGroup10 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup10", .Text = "RibbonGroup10"}
+        Me.TabSensitivity = New Elegant.Ui.RibbonTabPage() With {.Name = "TabSensitivity", .Text = "Sensitivity"}
+        Me.RibbonGroup10 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup10", .Text = "Sensitivity options"}
         Me.BTN_SensitivityAnalysisOptions = New Elegant.Ui.Button() With {.Name = "BTN_SensitivityAnalysisOptions", .Text = "SensitivityAnalysisOptions"}
-        Me.RIB_sensitivityResults = New Elegant.Ui.RibbonGroup() With {.Name = "RIB_sensitivityResults", .Text = "RIB sensitivityResults"}
-        Me.RibbonGroup12 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup12", .Text = "RibbonGroup12"}
+        Me.RIB_sensitivityResults = New Elegant.Ui.RibbonGroup() With {.Name = "RIB_sensitivityResults", .Text = "Strength reduction"}
+        Me.RibbonGroup12 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup12", .Text = "Sensitivity analysis"}
         Me.BTN_runSensitivity = New Elegant.Ui.Button() With {.Name = "BTN_runSensitivity", .Text = "runSensitivity"}
         Me.CBX_Sens_Variable = New Elegant.Ui.ComboBox() With {.Name = "CBX_Sens_Variable"}
         Me.TOG_FEM_PERFORM_C_PHI = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_PERFORM_C_PHI", .Text = "FEM PERFORM C PHI"}
@@ -1221,13 +1221,13 @@ Partial Class DeepMainElegant
         Me.TOG_DRAW_SOILZONE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_SOILZONE", .Text = "DRAW SOILZONE"}
         Me.Separator140 = New Elegant.Ui.Separator() With {.Name = "Separator140"}
         Me.BTN_SOILZONES_ERASE = New Elegant.Ui.Button() With {.Name = "BTN_SOILZONES_ERASE", .Text = "SOILZONES ERASE"}
-        Me.TabMonitoring = New Elegant.Ui.RibbonTabPage() With {.Name = "TabMonitoring", .Text = "TabMonitoring"}
-        Me.RGB_SiteMaster = New Elegant.Ui.RibbonGroup() With {.Name = "RGB_SiteMaster", .Text = "RGB SiteMaster"}
+        Me.TabMonitoring = New Elegant.Ui.RibbonTabPage() With {.Name = "TabMonitoring", .Text = "Monitoring"}
+        Me.RGB_SiteMaster = New Elegant.Ui.RibbonGroup() With {.Name = "RGB_SiteMaster", .Text = "Site monitoring"}
         Me.BTN_Open_SiteMaster = New Elegant.Ui.Button() With {.Name = "BTN_Open_SiteMaster", .Text = "Open SiteMaster"}
         Me.BTN_INCL_Add = New Elegant.Ui.Button() With {.Name = "BTN_INCL_Add", .Text = "INCL Add"}
-        Me.RibbonGroup_INCL_Results = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_INCL_Results", .Text = "INCL Results"}
+        Me.RibbonGroup_INCL_Results = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_INCL_Results", .Text = "Inclinometers and sensors"}
         Me.CHK_ShowDisplacements = New Elegant.Ui.CheckBox() With {.Name = "CHK_ShowDisplacements", .Text = "ShowDisplacements"}
-        Me.RibbonGroupTimeline = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupTimeline", .Text = "Timeline"}
+        Me.RibbonGroupTimeline = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupTimeline", .Text = "Time line"}
         Me.Slide_Date = New Elegant.Ui.Slider() With {.Name = "Slide_Date"}
         Me.BTN_AutoPlay = New Elegant.Ui.Button() With {.Name = "BTN_AutoPlay", .Text = "AutoPlay"}
         Me.CHK_UseTimeLine = New Elegant.Ui.CheckBox() With {.Name = "CHK_UseTimeLine", .Text = "UseTimeLine"}
@@ -1391,8 +1391,8 @@ Partial Class DeepMainElegant
         Me.TOG_GEN_DS_FROM_3D_EMBANKMENT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_GEN_DS_FROM_3D_EMBANKMENT", .Text = "GEN DS FROM 3D EMBANKMENT"}
         Me.TOG_DAMAGE_COST_CONTOUR_CATEGORY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DAMAGE_COST_CONTOUR_CATEGORY", .Text = "DAMAGE COST CONTOUR CATEGORY"}
         Me.TOG_ADD_SUBWAY_STATION = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ADD_SUBWAY_STATION", .Text = "ADD SUBWAY STATION"}
-        Me.RibbonTab3D = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTab3D", .Text = "Tab3D"}
-        Me.RibbonGroupMAP = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupMAP", .Text = "MAP"}
+        Me.RibbonTab3D = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTab3D", .Text = "3D"}
+        Me.RibbonGroupMAP = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupMAP", .Text = "Map and buildings"}
         Me.SPLT_BUILDINGS = New Elegant.Ui.SplitButton() With {.Name = "SPLT_BUILDINGS", .Text = "BUILDINGS"}
         Me.PopupMenu87 = New Elegant.Ui.PopupMenu()
         Me.Separator154E = New Elegant.Ui.Separator() With {.Name = "Separator154E"}
@@ -1402,21 +1402,21 @@ Partial Class DeepMainElegant
         Me.BTN_BLDG_IMPORT_FILE2 = New Elegant.Ui.Button() With {.Name = "BTN_BLDG_IMPORT_FILE2", .Text = "BLDG IMPORT FILE2"}
         Me.BTN_RemoveEXTstruct2 = New Elegant.Ui.Button() With {.Name = "BTN_RemoveEXTstruct2", .Text = "RemoveEXTstruct2"}
         Me.TOG_MOVE_PLAN2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_MOVE_PLAN2", .Text = "MOVE PLAN2"}
-        Me.RibbonGroupSUR = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupSUR", .Text = "SUR"}
+        Me.RibbonGroupSUR = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupSUR", .Text = "Import"}
         Me.Separator154 = New Elegant.Ui.Separator() With {.Name = "Separator154"}
         Me.Separator155 = New Elegant.Ui.Separator() With {.Name = "Separator155"}
-        Me.RibbonGroup113DSUP = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup113DSUP", .Text = "113DSUP"}
+        Me.RibbonGroup113DSUP = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup113DSUP", .Text = "3D supports"}
         Me.Panel22 = New Elegant.Ui.Panel() With {.Name = "Panel22"}
         Me.BTN_OPTIMIZE_3DFRAME2 = New Elegant.Ui.Button() With {.Name = "BTN_OPTIMIZE_3DFRAME2", .Text = "OPTIMIZE 3DFRAME2"}
-        Me.RibbonGroup11 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup11", .Text = "RibbonGroup11"}
-        Me.RibbonGroup3DGEN = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup3DGEN", .Text = "3DGEN"}
+        Me.RibbonGroup11 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup11", .Text = "3D view"}
+        Me.RibbonGroup3DGEN = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup3DGEN", .Text = "3D frame"}
         Me.SPLT_Images = New Elegant.Ui.SplitButton() With {.Name = "SPLT_Images", .Text = "Images"}
         Me.PopupMenu88 = New Elegant.Ui.PopupMenu()
         Me.BTN_ImgPlan2 = New Elegant.Ui.Button() With {.Name = "BTN_ImgPlan2", .Text = "ImgPlan2"}
         Me.Panel23_3D = New Elegant.Ui.Panel() With {.Name = "Panel23_3D"}
         Me.LAB_SUP_LEV = New Elegant.Ui.Label() With {.Name = "LAB_SUP_LEV", .Text = "SUP LEV"}
         Me.Panel12 = New Elegant.Ui.Panel() With {.Name = "Panel12"}
-        Me.RibbonGroup32 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup32", .Text = "RibbonGroup32"}
+        Me.RibbonGroup32 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup32", .Text = "Tunnels, utilities and transport"}
         Me.SPLT_MAP = New Elegant.Ui.SplitButton() With {.Name = "SPLT_MAP", .Text = "MAP"}
         Me.PopupMenu89 = New Elegant.Ui.PopupMenu()
         Me.BTN_MAP2 = New Elegant.Ui.ToggleButton() With {.Name = "BTN_MAP2", .Text = "MAP2"}
@@ -1523,12 +1523,12 @@ Partial Class DeepMainElegant
         Me.BTN_TRASPO_BASIC_CALC = New Elegant.Ui.Button() With {.Name = "BTN_TRASPO_BASIC_CALC", .Text = "TRASPO BASIC CALC"}
         Me.Separator158 = New Elegant.Ui.Separator() With {.Name = "Separator158"}
         Me.BTN_edit_Time_Histories = New Elegant.Ui.Button() With {.Name = "BTN_edit_Time_Histories", .Text = "edit Time Histories"}
-        Me.RibbonGroupPanel_EQ5 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel_EQ5", .Text = "EQ5"}
+        Me.RibbonGroupPanel_EQ5 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel_EQ5", .Text = "Seismic FEM"}
         Me.BTN_FEM_Seismic_Mode = New Elegant.Ui.DropDown() With {.Name = "BTN_FEM_Seismic_Mode", .Text = "FEM Seismic Mode"}
         Me.PopupMenu101 = New Elegant.Ui.PopupMenu()
         Me.BTN_FEM_SEISMIC_PSEUDOSTATIC = New Elegant.Ui.Button() With {.Name = "BTN_FEM_SEISMIC_PSEUDOSTATIC", .Text = "FEM SEISMIC PSEUDOSTATIC"}
         Me.BTN_FEM_SEISMIC_TIMEHISTORY = New Elegant.Ui.Button() With {.Name = "BTN_FEM_SEISMIC_TIMEHISTORY", .Text = "FEM SEISMIC TIMEHISTORY"}
-        Me.Ribbon_Dynamic_PostProcess = New Elegant.Ui.RibbonGroup() With {.Name = "Ribbon_Dynamic_PostProcess", .Text = "Dynamic PostProcess"}
+        Me.Ribbon_Dynamic_PostProcess = New Elegant.Ui.RibbonGroup() With {.Name = "Ribbon_Dynamic_PostProcess", .Text = "Dynamic results"}
         Me.CBX_dynamicTimestepView = New Elegant.Ui.ComboBox() With {.Name = "CBX_dynamicTimestepView"}
         Me.BTN_dynamicShowAnalysis = New Elegant.Ui.Button() With {.Name = "BTN_dynamicShowAnalysis", .Text = "dynamicShowAnalysis"}
         Me.BTN_FEM_THoptions = New Elegant.Ui.Button() With {.Name = "BTN_FEM_THoptions", .Text = "FEM THoptions"}
@@ -1545,7 +1545,7 @@ Partial Class DeepMainElegant
         Me.TOG_TreatWallAsLagging = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TreatWallAsLagging", .Text = "TreatWallAsLagging"}
         Me.TogDrawSoilReinfOnWall = New Elegant.Ui.ToggleButton() With {.Name = "TogDrawSoilReinfOnWall", .Text = "DrawSoilReinfOnWall"}
         Me.BTN_DriveMSE = New Elegant.Ui.Button() With {.Name = "BTN_DriveMSE", .Text = "DriveMSE"}
-        Me.RibbonGroup33MSE = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup33MSE", .Text = "33MSE"}
+        Me.RibbonGroup33MSE = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup33MSE", .Text = "MSE safety factors"}
         Me.TXT_MSE_FS_GEO = New Elegant.Ui.TextBox() With {.Name = "TXT_MSE_FS_GEO"}
         Me.TXT_MSE_PHI_STR = New Elegant.Ui.TextBox() With {.Name = "TXT_MSE_PHI_STR"}
         Me.Separator161GR = New Elegant.Ui.Separator() With {.Name = "Separator161GR"}
@@ -1580,7 +1580,7 @@ Partial Class DeepMainElegant
         Me.BTN_LC_CAN_S16_9_HIGH = New Elegant.Ui.Button() With {.Name = "BTN_LC_CAN_S16_9_HIGH", .Text = "LC CAN S16 9 HIGH"}
         Me.Separator162 = New Elegant.Ui.Separator() With {.Name = "Separator162"}
         Me.TXT_ViewHeight = New Elegant.Ui.NumericUpDown() With {.Name = "TXT_ViewHeight"}
-        Me.RibbonGroup33STC = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup33STC", .Text = "33STC"}
+        Me.RibbonGroup33STC = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup33STC", .Text = "Stone columns and BIM"}
         Me.DRP_DRAW_STONE_COL = New Elegant.Ui.DropDown() With {.Name = "DRP_DRAW_STONE_COL", .Text = "DRAW STONE COL"}
         Me.PopupMenu106 = New Elegant.Ui.PopupMenu()
         Me.TOG_DRAW_STONE_COLUMN = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_STONE_COLUMN", .Text = "DRAW STONE COLUMN"}
@@ -1619,7 +1619,7 @@ Partial Class DeepMainElegant
         Me.TOG_UseSteelForSecantShear = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UseSteelForSecantShear", .Text = "UseSteelForSecantShear"}
         Me.BTN_TBM_Profiles = New Elegant.Ui.Button() With {.Name = "BTN_TBM_Profiles", .Text = "TBM Profiles"}
         Me.BTN_TunnelGaskets = New Elegant.Ui.Button() With {.Name = "BTN_TunnelGaskets", .Text = "TunnelGaskets"}
-        Me.RGB_TunnelsFS = New Elegant.Ui.RibbonGroup() With {.Name = "RGB_TunnelsFS", .Text = "RGB TunnelsFS"}
+        Me.RGB_TunnelsFS = New Elegant.Ui.RibbonGroup() With {.Name = "RGB_TunnelsFS", .Text = "Tunnels"}
         Me.TXT_TBM_ConcretePHI = New Elegant.Ui.TextBox() With {.Name = "TXT_TBM_ConcretePHI"}
         Me.TXT_FS_Panel_hanging = New Elegant.Ui.TextBox() With {.Name = "TXT_FS_Panel_hanging"}
         Me.TXT_FS_GasketTunnel = New Elegant.Ui.TextBox() With {.Name = "TXT_FS_GasketTunnel"}
@@ -1670,12 +1670,12 @@ Partial Class DeepMainElegant
         Me.BTN_FloodAnalysisSettings = New Elegant.Ui.Button() With {.Name = "BTN_FloodAnalysisSettings", .Text = "FloodAnalysisSettings"}
         Me.TOG_WAVE_ISFLOODING = New Elegant.Ui.ToggleButton() With {.Name = "TOG_WAVE_ISFLOODING", .Text = "WAVE ISFLOODING"}
         Me.TOG_FLOW_ISFLOODING = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FLOW_ISFLOODING", .Text = "FLOW ISFLOODING"}
-        Me.RGROUP_DRAW_AUTO2 = New Elegant.Ui.RibbonGroup() With {.Name = "RGROUP_DRAW_AUTO2", .Text = "RGROUP DRAW AUTO2"}
-        Me.RibbonTabPageFEM3D = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPageFEM3D", .Text = "FEM3D"}
-        Me.RibbonGroupFEM3D_OPTS = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupFEM3D_OPTS", .Text = "FEM3D OPTS"}
-        Me.RibbonGroup33_FEM_VIEW = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup33_FEM_VIEW", .Text = "33 FEM VIEW"}
+        Me.RGROUP_DRAW_AUTO2 = New Elegant.Ui.RibbonGroup() With {.Name = "RGROUP_DRAW_AUTO2", .Text = "Automatic surfaces"}
+        Me.RibbonTabPageFEM3D = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPageFEM3D", .Text = "FEM 3D"}
+        Me.RibbonGroupFEM3D_OPTS = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupFEM3D_OPTS", .Text = "Model options"}
+        Me.RibbonGroup33_FEM_VIEW = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup33_FEM_VIEW", .Text = "View"}
         Me.BTN_VIEW_3D_FEM = New Elegant.Ui.Button() With {.Name = "BTN_VIEW_3D_FEM", .Text = "VIEW 3D FEM"}
-        Me.RibbonGroup3D_FEMRES = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup3D_FEMRES", .Text = "3D FEMRES"}
+        Me.RibbonGroup3D_FEMRES = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup3D_FEMRES", .Text = "Results"}
         Me.Tool_Erase3 = New Elegant.Ui.ToggleButton() With {.Name = "Tool_Erase3", .Text = "Erase3"}
         Me.BTN_TrainSections = New Elegant.Ui.Button() With {.Name = "BTN_TrainSections", .Text = "TrainSections"}
         Me.SPLT_FEM3D_MODEL_OPT = New Elegant.Ui.SplitButton() With {.Name = "SPLT_FEM3D_MODEL_OPT", .Text = "FEM3D MODEL OPT"}
@@ -1724,7 +1724,7 @@ Partial Class DeepMainElegant
         Me.TOG_FEM3D_HIDE_SOIL = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_HIDE_SOIL", .Text = "FEM3D HIDE SOIL"}
         Me.TOG_FEM3D_HIDE_WALLS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_HIDE_WALLS", .Text = "FEM3D HIDE WALLS"}
         Me.TOG_FEM3D_HideBuildings = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_HideBuildings", .Text = "FEM3D HideBuildings"}
-        Me.RibbonGroup33FEM3DSL = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup33FEM3DSL", .Text = "33FEM3DSL"}
+        Me.RibbonGroup33FEM3DSL = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup33FEM3DSL", .Text = "Surfaces and soils"}
         Me.SPLT_3D_SURFACES = New Elegant.Ui.SplitButton() With {.Name = "SPLT_3D_SURFACES", .Text = "3D SURFACES"}
         Me.PopupMenu116 = New Elegant.Ui.PopupMenu()
         Me.BTN_EDIT_GROUNDSURFACE = New Elegant.Ui.Button() With {.Name = "BTN_EDIT_GROUNDSURFACE", .Text = "EDIT GROUNDSURFACE"}
@@ -1760,7 +1760,7 @@ Partial Class DeepMainElegant
         Me.TOG_RESFEM3_SHELL_rz = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_rz", .Text = "RESFEM3 SHELL rz"}
         Me.TOG_FEM3D_HIDE_walers = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_HIDE_walers", .Text = "FEM3D HIDE walers"}
         Me.TOG_FEM3D_HIDE_struts = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_HIDE_struts", .Text = "FEM3D HIDE struts"}
-        Me.RibbonGroup33 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup33", .Text = "RibbonGroup33"}
+        Me.RibbonGroup33 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup33", .Text = "Mesh and calculate"}
         Me.BTN_FEM3D_GEN_MESH = New Elegant.Ui.Button() With {.Name = "BTN_FEM3D_GEN_MESH", .Text = "FEM3D GEN MESH"}
         Me.SPLT_FEM3D_CALC = New Elegant.Ui.SplitButton() With {.Name = "SPLT_FEM3D_CALC", .Text = "FEM3D CALC"}
         Me.PopupMenu119 = New Elegant.Ui.PopupMenu()
@@ -1788,7 +1788,7 @@ Partial Class DeepMainElegant
         Me.BTN_FEM3D_InsertStage = New Elegant.Ui.Button() With {.Name = "BTN_FEM3D_InsertStage", .Text = "FEM3D InsertStage"}
         Me.TOG_LimitCantileverShear = New Elegant.Ui.ToggleButton() With {.Name = "TOG_LimitCantileverShear", .Text = "LimitCantileverShear"}
         Me.BTN_LimitCantileverShear = New Elegant.Ui.Button() With {.Name = "BTN_LimitCantileverShear", .Text = "LimitCantileverShear"}
-        Me.RibbonGroup34UNDO = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup34UNDO", .Text = "34UNDO"}
+        Me.RibbonGroup34UNDO = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup34UNDO", .Text = "Model"}
         Me.CHK_UNDO_DISABLE = New Elegant.Ui.CheckBox() With {.Name = "CHK_UNDO_DISABLE", .Text = "UNDO DISABLE"}
         Me.BTN_FEM3D_SUMMARY = New Elegant.Ui.Button() With {.Name = "BTN_FEM3D_SUMMARY", .Text = "FEM3D SUMMARY"}
         Me.BTN_FEM_STAGEALL = New Elegant.Ui.Button() With {.Name = "BTN_FEM_STAGEALL", .Text = "FEM STAGEALL"}
@@ -1919,7 +1919,7 @@ Partial Class DeepMainElegant
         Me.SaveAsVersion2007_ = New Elegant.Ui.Button() With {.Name = "SaveAsVersion2007_", .Text = "SaveAsVersion2007"}
         Me.SaveAsVersion2006_ = New Elegant.Ui.Button() With {.Name = "SaveAsVersion2006_", .Text = "SaveAsVersion2006"}
         Me.ScreenTip1 = New Elegant.Ui.ScreenTip()
-        Me.RibbonGroup2 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup2", .Text = "RibbonGroup2"}
+        Me.RibbonGroup2 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup2", .Text = "More results"}
         Me.BTN_ShowTransparent = New Elegant.Ui.ToggleButton() With {.Name = "BTN_ShowTransparent", .Text = "ShowTransparent"}
         Me.RBTN_SCODES_EDIT = New Elegant.Ui.SplitButton() With {.Name = "RBTN_SCODES_EDIT", .Text = "SCODES EDIT"}
         Me.Panel3 = New Elegant.Ui.Panel() With {.Name = "Panel3"}
@@ -1936,7 +1936,7 @@ Partial Class DeepMainElegant
         Me.Separator14 = New Elegant.Ui.Separator() With {.Name = "Separator14"}
         Me.RBTM_CONC_ITA2000_ULT = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_ITA2000_ULT", .Text = "CONC ITA2000 ULT"}
         Me.RBTM_CONC_ITA2000_ALL = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_ITA2000_ALL", .Text = "CONC ITA2000 ALL"}
-        Me.RibbonGroup3 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup3", .Text = "RibbonGroup3"}
+        Me.RibbonGroup3 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup3", .Text = "Ratios"}
         Me.TOG_RAT_COMB = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RAT_COMB", .Text = "RAT COMB"}
         Me.TOG_RAT_Moment = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RAT_Moment", .Text = "RAT Moment"}
         Me.TOG_RAT_Shear = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RAT_Shear", .Text = "RAT Shear"}
@@ -1956,22 +1956,22 @@ Partial Class DeepMainElegant
         Me.BTN_SCODES_GEN_EUR_DA1 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_EUR_DA1", .Text = "SCODES GEN EUR DA1"}
         Me.Separator69 = New Elegant.Ui.Separator() With {.Name = "Separator69"}
         Me.Separator70 = New Elegant.Ui.Separator() With {.Name = "Separator70"}
-        Me.RibbonGroup_PileSettings = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_PileSettings", .Text = "PileSettings"}
+        Me.RibbonGroup_PileSettings = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_PileSettings", .Text = "Piles and nails"}
         Me.BTN_PileSettings = New Elegant.Ui.Button() With {.Name = "BTN_PileSettings", .Text = "PileSettings"}
         Me.Separator72 = New Elegant.Ui.Separator() With {.Name = "Separator72"}
         Me.LAB_SoilNailTestQskin = New Elegant.Ui.Label() With {.Name = "LAB_SoilNailTestQskin", .Text = "SoilNailTestQskin"}
         Me.ButtonGroupSlopeNailsQ = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroupSlopeNailsQ"}
         Me.Panel10 = New Elegant.Ui.Panel() With {.Name = "Panel10"}
-        Me.Group_UserGraphs = New Elegant.Ui.RibbonGroup() With {.Name = "Group_UserGraphs", .Text = "Group UserGraphs"}
+        Me.Group_UserGraphs = New Elegant.Ui.RibbonGroup() With {.Name = "Group_UserGraphs", .Text = "User graphs"}
         Me.BTN_UserGraphs = New Elegant.Ui.Button() With {.Name = "BTN_UserGraphs", .Text = "UserGraphs"}
         Me.RBTM_STR_Standard_3 = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_3", .Text = "STR Standard 3"}
         Me.Separator73 = New Elegant.Ui.Separator() With {.Name = "Separator73"}
         Me.TOG_SLP_RadiiWallBottom = New Elegant.Ui.Button() With {.Name = "TOG_SLP_RadiiWallBottom", .Text = "SLP RadiiWallBottom"}
-        Me.RibbonGroup27 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup27", .Text = "RibbonGroup27"}
+        Me.RibbonGroup27 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup27", .Text = "Support options"}
         Me.DRP_Supports = New Elegant.Ui.DropDown() With {.Name = "DRP_Supports", .Text = "Supports"}
         Me.PopupMenu56 = New Elegant.Ui.PopupMenu()
         Me.Separator43 = New Elegant.Ui.Separator() With {.Name = "Separator43"}
-        Me.RibbonGroup31 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup31", .Text = "RibbonGroup31"}
+        Me.RibbonGroup31 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup31", .Text = "Assistant"}
         Me.DRP_Loads = New Elegant.Ui.DropDown() With {.Name = "DRP_Loads", .Text = "Loads"}
         Me.PopupMenu57 = New Elegant.Ui.PopupMenu()
         Me.TOG_PILERES_LOCAL_REACT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_PILERES_LOCAL_REACT", .Text = "PILERES LOCAL REACT"}
@@ -2000,7 +2000,7 @@ Partial Class DeepMainElegant
         Me.btn_getstartedWiz2 = New Elegant.Ui.Button() With {.Name = "btn_getstartedWiz2", .Text = "getstartedWiz2"}
         Me.BTN_ExampleVideos = New Elegant.Ui.Button() With {.Name = "BTN_ExampleVideos", .Text = "ExampleVideos"}
         Me.BTN_TrainingVideos = New Elegant.Ui.Button() With {.Name = "BTN_TrainingVideos", .Text = "TrainingVideos"}
-        Me.RibbonGroup34W = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup34W", .Text = "34W"}
+        Me.RibbonGroup34W = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup34W", .Text = "Reports"}
         Me.BTN_Workshops = New Elegant.Ui.Button() With {.Name = "BTN_Workshops", .Text = "Workshops"}
         Me.Separator194_UNSAT = New Elegant.Ui.Separator() With {.Name = "Separator194_UNSAT"}
         Me.BTN_UnsatOptions = New Elegant.Ui.Button() With {.Name = "BTN_UnsatOptions", .Text = "UnsatOptions"}
@@ -2022,7 +2022,7 @@ Partial Class DeepMainElegant
         Me.Separator18 = New Elegant.Ui.Separator() With {.Name = "Separator18"}
         Me.Separator19 = New Elegant.Ui.Separator() With {.Name = "Separator19"}
         Me.RBTM_EQ_Rigid = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_Rigid", .Text = "EQ Rigid"}
-        Me.RibbonGroup4 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup4", .Text = "RibbonGroup4"}
+        Me.RibbonGroup4 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup4", .Text = "Load combinations"}
         Me.SPLT_LoadComb = New Elegant.Ui.SplitButton() With {.Name = "SPLT_LoadComb", .Text = "LoadComb"}
         Me.PANEL_LoadComb = New Elegant.Ui.Panel() With {.Name = "PANEL_LoadComb"}
         Me.CHK_UseLC = New Elegant.Ui.CheckBox() With {.Name = "CHK_UseLC", .Text = "UseLC"}
@@ -2041,8 +2041,8 @@ Partial Class DeepMainElegant
         Me.Separator25 = New Elegant.Ui.Separator() With {.Name = "Separator25"}
         Me.Separator26 = New Elegant.Ui.Separator() With {.Name = "Separator26"}
         Me.BTN_CodeAdvanced = New Elegant.Ui.Button() With {.Name = "BTN_CodeAdvanced", .Text = "CodeAdvanced"}
-        Me.RibbonTabPage14 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage14", .Text = "RibbonTabPage14"}
-        Me.RibbonGroup5 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup5", .Text = "RibbonGroup5"}
+        Me.RibbonTabPage14 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage14", .Text = "Structural design"}
+        Me.RibbonGroup5 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup5", .Text = "Capacity checks"}
         Me.CHK_Use_Custom_FS_TBGEO = New Elegant.Ui.CheckBox() With {.Name = "CHK_Use_Custom_FS_TBGEO", .Text = "Use Custom FS TBGEO"}
         Me.TXT_Tieback_FS_Geo = New Elegant.Ui.TextBox() With {.Name = "TXT_Tieback_FS_Geo"}
         Me.TOG_ShowMcap = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ShowMcap", .Text = "ShowMcap"}
@@ -2087,8 +2087,8 @@ Partial Class DeepMainElegant
         Me.TOG_RES_HDD_StressCheck = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RES_HDD_StressCheck", .Text = "RES HDD StressCheck"}
         Me.TOG_RES_HDD_Settlement = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RES_HDD_Settlement", .Text = "RES HDD Settlement"}
         Me.TOG_RES_HDD_Pmin = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RES_HDD_Pmin", .Text = "RES HDD Pmin"}
-        Me.BTN_SOE_AI_OPTS = New Elegant.Ui.RibbonTabPage() With {.Name = "BTN_SOE_AI_OPTS", .Text = "SOE AI OPTS"}
-        Me.RibbonGroup34_AI_OPTS = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup34_AI_OPTS", .Text = "34 AI OPTS"}
+        Me.BTN_SOE_AI_OPTS = New Elegant.Ui.RibbonTabPage() With {.Name = "BTN_SOE_AI_OPTS", .Text = "AI"}
+        Me.RibbonGroup34_AI_OPTS = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup34_AI_OPTS", .Text = "Excavation designer"}
         Me.SPLIT_AI_EXC = New Elegant.Ui.SplitButton() With {.Name = "SPLIT_AI_EXC", .Text = "SPLIT AI EXC"}
         Me.PopupMenu132 = New Elegant.Ui.PopupMenu()
         Me.BTN_AI_SOE_CALC = New Elegant.Ui.Button() With {.Name = "BTN_AI_SOE_CALC", .Text = "AI SOE CALC"}
@@ -2140,37 +2140,144 @@ Partial Class DeepMainElegant
         Me.TOG_BIM_ExportGroundSurfaceAsSLAB = New Elegant.Ui.ToggleButton() With {.Name = "TOG_BIM_ExportGroundSurfaceAsSLAB", .Text = "BIM ExportGroundSurfaceAsSLAB"}
         Me.SPLT_Reports = New Elegant.Ui.SplitButton() With {.Name = "SPLT_Reports", .Text = "Reports"}
         Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Ribbon1, Me._PanelMain})
-        Me.Ribbon1.TabPages.AddRange(New System.Windows.Forms.TabPage() {Me.RibbonTabPage6, Me.RibbonTabPage1, Me.RibbonTabPage2, Me.RibbonTabPage5, Me.RibbonTabPage7, Me.RibbonTabPage9, Me.RibbonTabPage10, Me.RibbonTabPage11, Me.RibbonTabPage12, Me.RibbonTabPage13, Me.RibbonTabPageOptimize, Me.RibbonSlope, Me.RibbonTabPageMSE, Me.RibbonTabPage3, Me.RibbonTabPage4, Me.RibbonTabPage8, Me.TabSensitivity, Me.TabMonitoring, Me.RibbonTab3D, Me.RibbonTabPageFEM3D, Me.RibbonTabPage14, Me.BTN_SOE_AI_OPTS})
-        Me.RibbonTabPage1.Controls.AddRange(New System.Windows.Forms.Control() {Me.panelInfo})
-        Me.RibbonTabPage5.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroupPanel19, Me.RibbonGroupPanel32, Me.RibbonGroupPanel1})
-        Me.RibbonGroupPanel1.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnProjectInfo, Me.BTN_MoveModel, Me.btnDesignSectionInfo, Me.btnEditSection})
-        Me.RibbonTabPage13.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup_ACT, Me.RibbonGroup7, Me.RibbonGroup8, Me.RibbonGroup9, Me.RibbonGroup13, Me.RibbonGroupPanel7, Me.RibbonGroupPanel17, Me.RibbonGroup16, Me.RibbonGroupPanel16, Me.RibbonGroupPanel18, Me.RibbonGroupPanel25, Me.RibbonGroupPanel_EQ1, Me.RibbonGroupPanel_EQ2, Me.RibbonGroupPanel_EQ3, Me.RibbonGroupPanel_EQ4, Me.RibbonGroup28, Me.RibbonGroup29, Me.RibbonGroup30, Me.RibbonGroupPanel_WallFriction, Me.RibbonGroup_Conventional_Methods, Me.RibbonGroupPanel24, Me.RibbonGroup_Results_Stability, Me.RBTN_Results_Moment, Me.RibbonGroup36, Me.RibbonGroup_Results_SoilMass, Me.RibbonGroup38, Me.RibbonGroup44, Me.RibbonGroup45, Me.RibbonGroup46, Me.RibbonGroupBefRawData, Me.RibbonGroup_Conventional_WallEmbed, Me.RibbonGroup_Paratie_Zcut, Me.RibbonGroup_Conventional_Basal, Me.RibbonGroup53, Me.RibbonGroup54, Me.RibbonGroup55, Me.RibbonGroup56, Me.RibbonGroup_Conventional_OptimizeToe, Me.RibbonGroup58, Me.RibbonGroup59})
-        Me.RibbonTabPage13.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup60, Me.RibbonGroup61, Me.RibbonGroup62, Me.RibbonGroup63, Me.RibbonGroup64, Me.RibbonGroup65, Me.RibbonGroup66, Me.RibbonGroupPanel46, Me.RibbonGroup1, Me.RibbonGroup6, Me.RGROUP_PARATIE_FS, Me.RibbonGroup14, Me.GROUP_Cracking, Me.RibbonGroup15})
-        Me.RibbonGroup7.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnDesignSectionView, Me.btnDesignSectionAdd, Me.btnDeleteSection})
-        Me.RibbonGroup13.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label18, Me.btnSettings, Me.RBTN_Activate, Me.Button1})
-        Me.RibbonGroupPanel25.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_StatisticalSoilParam, Me.CHK_UseSoilBond})
-        Me.RibbonGroupPanel_EQ1.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_UseSeismic})
-        Me.RibbonGroupPanel_EQ4.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label4, Me.Label7, Me.Label5, Me.Label6, Me.RibbonDrop_EQ_Method, Me.RibbonButton6, Me.CHK_EQ_FromHexc, Me.RTXT_EQ_B, Me.RBTN_EQ_PAR_Water, Me.RBTN_EQ_EditParatie})
-        Me.RibbonGroupPanel24.Controls.AddRange(New System.Windows.Forms.Control() {Me.TXT_DeltaZ, Me.LabelDummy6, Me.Label10, Me.Label15, Me.Separator5, Me.RibbonDrop_Wall1_D, Me.RibbonDrop_Drive_FrictionMode, Me.RibbonDrop_RES_FrictionMode, Me.RTXT_Wall1_D, Me.Separator4, Me.RibbonDrop_Wall2_D, Me.RibbonDrop_Drive_FrictionMode2, Me.RibbonDrop_RES_FrictionMode2, Me.RTXT_Wall2_D, Me.RibbonDrop_SupportModel, Me.RibbonDropDown_Cantilever, Me.RBTN_StageMethods})
+        Me.Ribbon1.TabPages.AddRange(New System.Windows.Forms.TabPage() {Me.RibbonTabPage1, Me.RibbonTabPage5, Me.RibbonTabPage9, Me.RibbonTabPage11, Me.RibbonTabPage12, Me.RibbonTabPage10, Me.RibbonTabPage13, Me.RibbonTabPage14, Me.RibbonTabPage7, Me.RibbonTabPage8, Me.RibbonTabPage3, Me.RibbonTabPage4, Me.RibbonTabPageOptimize, Me.RibbonSlope, Me.RibbonTabPageMSE, Me.TabSensitivity, Me.TabMonitoring, Me.RibbonTab3D, Me.RibbonTabPageFEM3D, Me.BTN_SOE_AI_OPTS, Me.RibbonTabPage6, Me.RibbonTabPage2})
+        Me.RibbonTabPage1.Controls.AddRange(New System.Windows.Forms.Control() {Me.panelInfo, Me.RibbonGroupPanel1, Me.RibbonGroup54, Me.RibbonGroup44, Me.RibbonGroup45, Me.RibbonGroup13, Me.RibbonGroup7, Me.RibbonGroup23, Me.RibbonGroup_ACT})
+        Me.RibbonTabPage5.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroupPanel25, Me.RibbonGroupPanel32, Me.RibbonGroupPanel19, Me.RibbonGroupPanel7, Me.RibbonGroupPanel16})
+        Me.RibbonTabPage9.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup16, Me.RibbonGroup8, Me.RibbonGroup27, Me.RibbonGroup4})
+        Me.RibbonTabPage11.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup30, Me.RibbonGroupPanel18, Me.RibbonGroupPanel17, Me.RibbonGroup55, Me.RibbonGroup9})
+        Me.RibbonTabPage12.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroupPanel_EQ1, Me.RibbonGroupPanel_EQ2, Me.RibbonGroupPanel_EQ3, Me.RibbonGroupPanel_EQ4, Me.RibbonGroupPanel_EQ5})
+        Me.RibbonTabPage10.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup_Conventional_Methods, Me.RibbonGroupPanel_WallFriction, Me.RibbonGroupPanel24, Me.RibbonGroup_Conventional_WallEmbed, Me.RibbonGroup_Conventional_Basal, Me.RibbonGroup_Conventional_OptimizeToe, Me.RibbonGroup28})
+        Me.RibbonTabPage13.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroupBefRawData, Me.RibbonGroup_Paratie_Zcut, Me.RGROUP_PARATIE_FS, Me.RibbonGroup53, Me.RibbonGroup6, Me.RibbonGroup26})
+        Me.RibbonTabPage14.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup29, Me.RibbonGroup60, Me.RibbonGroup5, Me.GROUP_Cracking, Me.RibbonGroup_PileSettings})
+        Me.RibbonTabPage7.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup_Results_Stability, Me.RBTN_Results_Moment, Me.RibbonGroup36, Me.RibbonGroup_Results_SoilMass, Me.RibbonGroup38, Me.RibbonGroup2, Me.RibbonGroup3})
+        Me.RibbonTabPage8.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup1, Me.RibbonGroupDiagrams, Me.RibbonGroupFEM, Me.Ribbon_Dynamic_PostProcess, Me.Group_UserGraphs})
+        Me.RibbonTabPage3.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup46, Me.RibbonGroup34W, Me.RibbonGroup61, Me.RibbonGroup62, Me.RibbonGroup63, Me.RibbonGroup64, Me.RibbonGroup65})
     End Sub
 
     Private Sub InitializeComponentPart7()
-        Me.RibbonGroup_Results_Stability.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_Results_WallFS, Me.RBTN_Results_Global, Me.RBTN_Results_GlobalContours, Me.RBTN_Results_GlobalSlices})
-        Me.RBTN_Results_Moment.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_Results_WallM, Me.RBTN_Results_Shear, Me.RBTN_Results_Displacement, Me.RBTN_Results_SupportR})
-        Me.RibbonGroup36.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_Results_Sht_Wall, Me.RBTN_Results_Svt_Wall, Me.RBTN_Results_Sve_Wall, Me.RBTN_Results_q, Me.RBTN_Results_EQ, Me.RBTN_Results_Uwall})
-        Me.RibbonGroup_Results_SoilMass.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_Results_Ucontours, Me.RBTN_Results_Whead, Me.RBTN_Results_WaterGrid, Me.RBTN_Results_UpliftFS, Me.RBTN_Results_SVTcontours, Me.RBTN_Results_SveContours})
-        Me.RibbonGroup38.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_Results_ShowMinMax, Me.RBTN_Results_Envelope})
+        Me.RibbonTabPage4.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup66, Me.RibbonGroup58, Me.RibbonGroupPanel46})
+        Me.RibbonTabPageOptimize.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup17, Me.RibbonGroup18, Me.Group_GEO_OPT, Me.RibbonGroup19, Me.RibbonGroup56})
+        Me.RibbonSlope.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup48, Me.Ribbon_SLP_Draw, Me.RGROUP_DRAW_AUTO2, Me.RibbonGroup20, Me.Ribbon_SlopeCode, Me.RibbonGroup21, Me.RibbonGroup22, Me.Ribbon_SlopeCalculate, Me.Ribbon_Scracth, Me.RibbonGroup24})
+        Me.RibbonTabPageMSE.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup25, Me.RibbonGroupMSE, Me.RibbonGroup33MSE})
+        Me.TabSensitivity.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup10, Me.RIB_sensitivityResults, Me.RibbonGroup12})
+        Me.TabMonitoring.Controls.AddRange(New System.Windows.Forms.Control() {Me.RGB_SiteMaster, Me.RibbonGroup_INCL_Results, Me.RibbonGroupTimeline})
+        Me.RibbonTab3D.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroupMAP, Me.RibbonGroupSUR, Me.RibbonGroup113DSUP, Me.RibbonGroup11, Me.RibbonGroup3DGEN, Me.RibbonGroup32, Me.RibbonGroup33STC, Me.RGB_TunnelsFS, Me.RibbonGroup59})
+        Me.RibbonTabPageFEM3D.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroupFEM3D_OPTS, Me.RibbonGroup33_FEM_VIEW, Me.RibbonGroup33, Me.RibbonGroup3D_FEMRES, Me.RibbonGroup33FEM3DSL, Me.RibbonGroup34UNDO})
+        Me.BTN_SOE_AI_OPTS.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup34_AI_OPTS, Me.RibbonGroup31})
+        Me.RibbonTabPage6.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup15, Me.RibbonGroup14})
+        Me.RibbonTabPage2.Controls.AddRange(New System.Windows.Forms.Control() {Me.GRB_BatchOptions})
+        Me.panelInfo.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnProjectInfo, Me.BTN_MoveModel, Me.BTN_recentFiles, Me.listMeasurementUnits, Me.LAB_L5, Me.DropDown1, Me.BTN_ImportABIM})
+        Me.RibbonGroupPanel1.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnDesignSectionInfo, Me.btnEditSection, Me.ListBoringDS})
+        Me.RibbonGroup54.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnDesignSectionView, Me.btnDesignSectionAdd, Me.btnDeleteSection, Me.buttonAddBlankDS, Me.btnMoveUp, Me.btnMoveDown})
+        Me.RibbonGroup44.Controls.AddRange(New System.Windows.Forms.Control() {Me.LabelCalculate, Me.ButtonGroup2, Me.SPLT_Wizard2D, Me.BTN_Cancel, Me.TOG_EnableMultiThread, Me.BTN_StageCalculations})
         Me.RibbonGroup45.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_ShowWarnings, Me.RBTN_ShowSummaryALL, Me.RBTN_ShowSummary})
-        Me.RibbonGroup46.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_Print_Screen})
+        Me.RibbonGroup13.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnSettings, Me.RBTN_Activate, Me.listLanguages, Me.TOG_Speech, Me.PAN_SPEECH, Me.BTN_MODS, Me.BTN_StartSettings})
+        Me.RibbonGroup7.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label18, Me.Button1})
+        Me.RibbonGroup23.Controls.AddRange(New System.Windows.Forms.Control() {Me.DropSave, Me.DropOpen})
+        Me.RibbonGroup_ACT.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_CloseProgram})
+        Me.RibbonGroupPanel25.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnSoilTypes2, Me.RBTN_EditBoring2, Me.BTN_SoilChangeCommands, Me.RBTN_StatisticalSoilParam, Me.CHK_UseSoilBond, Me.SPL_BORING_SHOW})
+        Me.RibbonGroupPanel32.Controls.AddRange(New System.Windows.Forms.Control() {Me.editEditWall1, Me.btnEditWall2B, Me.DropDown2, Me.BTN_STR_MatChange2, Me.MNU_UseRightWall, Me.TOG_NoWalls, Me.TOG_DrawBasementWall})
+        Me.RibbonGroupPanel19.Controls.AddRange(New System.Windows.Forms.Control() {Me.RTXT_SurfaceEL_EL, Me.RTXT_SurfaceEL_Center, Me.RTXT_SurfaceEL_R, Me.Separator6, Me.RibbonDrop_SurfaceOptions, Me.Panel8, Me.Label2, Me.LAB_CenterEL, Me.Label8})
+        Me.RibbonGroupPanel7.Controls.AddRange(New System.Windows.Forms.Control() {Me.RTXT_Water_Left, Me.RTXT_Water_Center, Me.RTXT_Water_Right, Me.RibbonDrop_WaterMode, Me.RibbonDrop_DrainedMode, Me.btnWater, Me.Panel7, Me.LAB_W_L, Me.LAB_W_C, Me.LAB_W_R, Me.Label1})
+        Me.RibbonGroupPanel16.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_Stage_Add, Me.DRP_STAGES_DEL, Me.btnToolExcavate2, Me.btnToolBackfill2, Me.Separator45})
+        Me.RibbonGroup16.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnAddStripSurcharge2, Me.btnAddSurfaceLineLoad, Me.btnAddWallSurcharge2, Me.btnAddWallLineLoad2, Me.btnDrawMoment2, Me.btnAddPrescribed2, Me.Separator75, Me.btnAddBuilding2, Me.btnDrawFooting2, Me.btnAdd3Dsurcharge, Me.Separator77, Me.SeparatorLoadAdvanced, Me.RBTN_ElasticLoadOoptions2, Me.DRP_Loads, Me.TOG_ADD_TRAIN_LOAD})
+        Me.RibbonGroup8.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnAddTieback3, Me.btnAddStrut3, Me.btnAddRaker2, Me.btnAddSlab2, Me.btnAddFixed2, Me.btnAddSpring2, Me.btnAddWalerSupport2, Me.btnAddHeelblock2, Me.btnDrawWalerBeam2, Me.Separator43})
+        Me.RibbonGroup27.Controls.AddRange(New System.Windows.Forms.Control() {Me.DRP_Supports, Me.RDROP_AutoTB, Me.SPLT_TIEBACK_STR_MODE, Me.TOG_CNmethodStiffness, Me.TOG_SupportElements, Me.TOG_IGNORE_SUP_ELEMENTS})
+        Me.RibbonGroup4.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLT_LoadComb, Me.PANEL_LoadComb, Me.CHK_UseLC, Me.CBX_LoadCombs, Me.Label3})
+        Me.RibbonGroup30.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonDrop_AnalysisType, Me.DRP_ProblemType, Me.LabelMeshDelta, Me.TXT_DeltaZ, Me.LAB_L2, Me.ButtonGroupMeshDeltaValue})
+        Me.RibbonGroupPanel18.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPL_AdvancedNLoptions, Me.SPLT_NL_Arching, Me.TOG_UseRowesMethod, Me.TOG_NetWaterPressures, Me.TOG_Clough, Me.TOG_CloughUseMod, Me.TOG_Settle_Calc})
+        Me.RibbonGroupPanel17.Controls.AddRange(New System.Windows.Forms.Control() {Me.CBX_PileAnalysisProfile, Me.BTN_EditPileAnalysisProfile, Me.SPLT_BEARING_CAP, Me.TXT_FS_Shaft, Me.TXT_FS_Bearing})
+        Me.RibbonGroup55.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_FEM_OPT, Me.BTN_FEM_STAGE_OPTIONS, Me.BTN_PassiveSofteningOpt, Me.BTN_SteppedWalls_Opt, Me.BTN_RollerLoads, Me.BTN_ImpactLoads, Me.BTN_EditBearingPlates, Me.BTN_UnsatOptions, Me.BTN_TransientParameters})
+        Me.RibbonGroup9.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLT_TEST_ActiveWedges, Me.SPLT_THRUST, Me.DRP_ThrustMode, Me.SPLT_CPT, Me.SPLT_STATISTICAL_RES, Me.BTN_SOIL_EST_MAP_DOWN, Me.BTN_SOIL_EST_MAP_UP})
+        Me.RibbonGroupPanel_EQ1.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_UseSeismic, Me.LabelConventionalSeismic, Me.ButtonGroup5})
+        Me.RibbonGroupPanel_EQ2.Controls.AddRange(New System.Windows.Forms.Control() {Me.RTXT_EQ_Ax, Me.RTXT_EQ_Az, Me.ButtonGroupSeismAx, Me.ButtonGroupSeismicAz})
+        Me.RibbonGroupPanel_EQ3.Controls.AddRange(New System.Windows.Forms.Control() {Me.DRP_EQ_Mode_TwoWalls, Me.TOG_EQ_ActiveCFS, Me.TOG_EQ_MO_TO_ROCK, Me.BTN_HighSeismicCriteria})
+        Me.RibbonGroupPanel_EQ4.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label4, Me.Label7, Me.Label5, Me.Label6, Me.RibbonDrop_EQ_Method, Me.RibbonButton6, Me.CHK_EQ_FromHexc, Me.RTXT_EQ_B, Me.RBTN_EQ_PAR_Water, Me.RBTN_EQ_EditParatie})
+        Me.RibbonGroupPanel_EQ5.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_FEM_Seismic_Mode})
+        Me.RibbonGroup_Conventional_Methods.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonDrop_Drive, Me.RibbonDrop_Resist, Me.RibbonDrop_DR_BelowSub, Me.RBTN_DriveFluidPressures, Me.RBTN_Kp_USER, Me.BTN_DRIVE_KaMULT, Me.BTN_MinDrivingPressures, Me.DRP_BEAM_LEM})
+        Me.RibbonGroupPanel_WallFriction.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonDrop_Drive_FrictionMode, Me.RibbonDrop_RES_FrictionMode, Me.RibbonDrop_Wall1_D, Me.RTXT_Wall1_D, Me.Separator4, Me.RibbonDrop_Drive_FrictionMode2, Me.RibbonDrop_RES_FrictionMode2, Me.RibbonDrop_Wall2_D, Me.RTXT_Wall2_D})
+        Me.RibbonGroupPanel24.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonDrop_SupportModel, Me.RibbonDropDown_Cantilever, Me.RBTN_StageMethods})
+        Me.RibbonGroup_Conventional_WallEmbed.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLT_ToeFS, Me.LabelOptimizeWallEmb, Me.ButtonGroupWallEmb, Me.TXT_ToeMinFS_CANT, Me.TOG_FS_TIP_WEDGE, Me.TOG_TOE_FS_UseTipResistance, Me.TOG_FS_ROT_NETMETHOD})
+        Me.RibbonGroup_Conventional_Basal.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLT_Basal, Me.ButtonGroupBEFStability})
+        Me.RibbonGroup_Conventional_OptimizeToe.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_Toe_AutoDesign, Me.TXT_ToeMinFS, Me.RTXT_TOE_DL})
+        Me.RibbonGroup28.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_IgnorePassiveOverDepth, Me.BTN_Resist_PassiveSlope, Me.BTN_EditMaxPassivePressureLimit, Me.BTN_DR_UserPressureBelowGrade_Edit})
         Me.RibbonGroupBefRawData.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_PAR_ShowInput, Me.RBTN_PAR_ShowOutput, Me.RBTN_PAR_ShowXYE, Me.CHK_Paratie_CopyToDirectory})
-        Me.RibbonGroup53.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_UseZcut, Me.TXT_Zcut})
-        Me.RibbonGroup60.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonDrop_SteelCode_Allow, Me.RDROP_STR_Standard, Me.RBTN_CONC_Code, Me.CHK_Use_WallFS, Me.CHK_IncludeAxial, Me.RTXT_Wall_STR_FS, Me.RBTN_OptimizeOptions, Me.CHK_Optimize_Supports, Me.CHK_Optimize_Wall, Me.CHK_Toe_AutoDesign, Me.TXT_ToeMinFS, Me.RTXT_TOE_DL})
+        Me.RibbonGroup_Paratie_Zcut.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_UseZcut, Me.TXT_Zcut})
+        Me.RGROUP_PARATIE_FS.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_UseParatieConventionalFS})
+        Me.RibbonGroup53.Controls.AddRange(New System.Windows.Forms.Control() {Me.PAN_WALL_DELTA_DRIVE1, Me.LAB_WALL1_DELTA, Me.RTXT_Wall1_Ddrive, Me.PAN_WALL_DELTA_DRIVE2, Me.LAB_WALL2_DELTA, Me.RTXT_Wall2_Drive})
+        Me.RibbonGroup6.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_DoNotPerformWallSTR, Me.TOG_HideWallElementResults, Me.TOG_ShowTiebackDims, Me.TOG_ShearStrength})
+        Me.RibbonGroup26.Controls.AddRange(New System.Windows.Forms.Control() {Me.LabelCopyFileInWD, Me.ButtonGroup6})
+        Me.RibbonGroup29.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonDrop_SCODE, Me.LABEL_SOILCODE, Me.SPL_CodeOptions, Me.RBTN_SCODES_EDIT, Me.SPLT_EC7_2023, Me.DRP_SCODES_USACE, Me.DRP_SCODES_CALTRANS, Me.DRP_HK_CODES, Me.DRP_CODES_CAN, Me.SPLT_CN_LoadCombs})
+        Me.RibbonGroup60.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonDrop_SteelCode_Allow, Me.RDROP_STR_Standard, Me.RBTN_CONC_Code, Me.CHK_Use_WallFS, Me.CHK_IncludeAxial, Me.RTXT_Wall_STR_FS, Me.TOG_UsePlasticModulusSheetPiles})
+        Me.RibbonGroup5.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_Use_Custom_FS_TBGEO, Me.TXT_Tieback_FS_Geo, Me.TXT_Tieback_FS_STR, Me.CHK_CalculateGEOaxial, Me.TOG_ShowMcap, Me.TOG_ShowVcap, Me.TOG_ConsiderServiceConc, Me.TOG_CodesShowIndividual, Me.TOG_IgnoreHoopAction})
+        Me.GROUP_Cracking.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_UseLongTerm, Me.TXT_CrackLongTerm, Me.TXT_CrackShortTerm})
+        Me.RibbonGroup_PileSettings.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_PileSettings, Me.Separator72, Me.LAB_SoilNailTestQskin, Me.ButtonGroupSlopeNailsQ, Me.Panel10, Me.CHK_SoilNailTestQskin})
+        Me.RibbonGroup_Results_Stability.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_Results_WallFS, Me.RBTN_Results_Global, Me.RBTN_Results_GlobalContours, Me.RBTN_Results_GlobalSlices})
+        Me.RBTN_Results_Moment.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_Results_WallM, Me.RBTN_Results_Shear, Me.RBTN_Results_Displacement, Me.RBTN_Results_SupportR, Me.RBTN_Results_Axial, Me.RBTN_Results_ShTotal})
+        Me.RibbonGroup36.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_Results_Sht_Wall, Me.RBTN_Results_Svt_Wall, Me.RBTN_Results_Sve_Wall, Me.RBTN_Results_q, Me.RBTN_Results_EQ, Me.RBTN_Results_Uwall, Me.RBTN_Results_SHapparent})
+        Me.RibbonGroup_Results_SoilMass.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_Results_Ucontours, Me.RBTN_Results_Whead, Me.RBTN_Results_WaterGrid, Me.RBTN_Results_UpliftFS, Me.RBTN_Results_SVTcontours, Me.RBTN_Results_SveContours, Me.RBTN_Results_iHYD})
+        Me.RibbonGroup38.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_Results_ShowMinMax, Me.RBTN_Results_Envelope})
+        Me.RibbonGroup2.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_Results_GlobalEnv, Me.RBTN_Results_STR, Me.RBTN_Results_WaterNet, Me.RBTN_Results_Wlineload, Me.RBTN_Results_Settlement, Me.BTN_ShowTransparent, Me.RBTN_Hoop_Force})
+        Me.RibbonGroup3.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_RAT_COMB, Me.TOG_RAT_Moment, Me.TOG_RAT_Shear, Me.SPLT_Settlements})
+        Me.RibbonGroup1.Controls.AddRange(New System.Windows.Forms.Control() {Me.RDROP_Legend, Me.MNU_DIS_MOM_SHEAR, Me.MNU_DIS_PRESSURES, Me.RDROP_DisplayResults, Me.TOG_DisplayRatiosAsDiagrams, Me.RBTN_ShowDiagrams})
+        Me.RibbonGroupDiagrams.Controls.AddRange(New System.Windows.Forms.Control() {Me.MNU_DIS_M_Gradient, Me.TOG_ShowGlobalAxes})
+        Me.RibbonGroupFEM.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_FEM_Uwater, Me.TOG_FEM_WaterH, Me.TOG_FEM_SVT, Me.TOG_FEM_SVE, Me.TOG_FEM_MESH, Me.TOG_FEM_ShE, Me.TOG_FEM_SHEAR, Me.TOG_FEM_DX, Me.TOG_FEM_DZ, Me.TOG_FEM_Uexcess, Me.TOG_FE_DEFORMED_MESH, Me.TOG_FE_YIELD_POINTS, Me.DRP_FEM_Arrows, Me.DRP_FEM_q, Me.DRP_FEM_sprin, Me.DRP_FE_SHOW, Me.DRP_FE_SEC, Me.TOG_UTL_CONTOURS_NO})
+        Me.Ribbon_Dynamic_PostProcess.Controls.AddRange(New System.Windows.Forms.Control() {Me.CBX_dynamicTimestepView, Me.BTN_dynamicShowAnalysis, Me.BTN_FEM_THoptions})
+        Me.Group_UserGraphs.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_UserGraphs})
+        Me.RibbonGroup46.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_Print_Screen, Me.SPLT_Reports, Me.BTN_DXF})
+        Me.RibbonGroup34W.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_REP_Print_Current, Me.BTN_REP_Print_AllDS, Me.BTN_REP_Print_DSreportALL, Me.BTN_REP_Print_DSreport, Me.BTN_REP_Print_QuickSummary, Me.BTN_REP_FullOptions})
         Me.RibbonGroup61.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnGRID, Me.btnAxesOnOff, Me.btnSNAP, Me.btnSnapOption})
         Me.RibbonGroup62.Controls.AddRange(New System.Windows.Forms.Control() {Me.ToolBarButton45N, Me.ToolBarButton46N, Me.ToolBarButton47N, Me.ToolBarButton48N})
-        Me.RibbonGroup63.Controls.AddRange(New System.Windows.Forms.Control() {Me.ToolBarButton45NN, Me.ToolBarButton46NN, Me.ToolBarButton47NN, Me.TLB_ShowAssumptions, Me.TLB_ShowKaKp})
-        Me.RibbonGroup64.Controls.AddRange(New System.Windows.Forms.Control() {Me.TLSTR_TopView, Me.TLSTR_2Dplan, Me.TLSTR_3D})
-        Me.RibbonGroup65.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label19, Me.CBX_DrawItemToGraphics})
-        Me.RibbonGroup66.Controls.AddRange(New System.Windows.Forms.Control() {Me.MNU_Gen3D, Me.RBTN_CostOptions, Me.CHK_Cost_Calc, Me.CHK_Schedule_Use, Me.RBTN_Crews, Me.RBTN_StageTimes, Me.RBTN_Expenses, Me.ListBoringDS, Me.RTXT_SurfaceEL_EL, Me.RTXT_SurfaceEL_Center, Me.RTXT_SurfaceEL_R, Me.Separator6, Me.RibbonDrop_SurfaceOptions, Me.RTXT_Water_Left, Me.RTXT_Water_Center, Me.RTXT_Water_Right, Me.BTN_Stage_Add, Me.Label1, Me.RibbonDrop_DrainedMode, Me.Panel4, Me.ButtonGroup1, Me.RBTN_Show_CF, Me.RBTN_Show_Dim, Me.RBTN_Show_Assumptions, Me.RBTN_ShowXY, Me.btnAxesOn2, Me.RBTN_Snap, Me.RBTN_ZoomIn, Me.RBTN_ZoomOut, Me.RBTN_ZoomAll, Me.ButtonGroup2, Me.LabelCalculate, Me.listMeasurementUnits, Me.listLanguages, Me.LAB_L2, Me.LAB_L5})
+        Me.RibbonGroup63.Controls.AddRange(New System.Windows.Forms.Control() {Me.ToolBarButton45NN, Me.ToolBarButton46NN, Me.ToolBarButton47NN, Me.TLB_ShowAssumptions, Me.TLB_ShowKaKp, Me.RBTN_Show_CF, Me.RBTN_Show_Dim, Me.RBTN_Show_Assumptions, Me.RBTN_ShowXY})
+        Me.RibbonGroup64.Controls.AddRange(New System.Windows.Forms.Control() {Me.TLSTR_TopView, Me.TLSTR_2Dplan, Me.TLSTR_3D, Me.RBTN_ZoomIn, Me.RBTN_ZoomOut, Me.RBTN_ZoomAll, Me.TOG_Zoom1to1})
+        Me.RibbonGroup65.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label19, Me.CBX_DrawItemToGraphics, Me.btnAxesOn2, Me.RBTN_Snap})
+        Me.RibbonGroup66.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_CostOptions, Me.CHK_Cost_Calc, Me.LabelCalculateCosts, Me.ButtonGroup7, Me.BTN_EstimateCost})
+        Me.RibbonGroup58.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_Schedule_Use, Me.LabelEstimateProjSch, Me.ButtonGroup8, Me.RBTN_Crews, Me.RBTN_StageTimes, Me.RBTN_Expenses, Me.BTN_Duration})
+        Me.RibbonGroupPanel46.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_Results_Cost, Me.RBTN_Results_Time, Me.RBTN_Results_Tables})
+        Me.RibbonGroup17.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_DES_Support})
+        Me.RibbonGroup18.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_Redesign_Options, Me.BTN_WedgeOptions, Me.TOG_OptimizeWedge})
+        Me.Group_GEO_OPT.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_AutoDes_GEO_TB, Me.TOG_AutoDesignWall})
+        Me.RibbonGroup19.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_OptimizeOptions, Me.CHK_Optimize_Supports, Me.CHK_Optimize_Wall, Me.BTN_OPT_SUPPORT_LOCATIONS, Me.BTN_OptimizeAll})
+        Me.RibbonGroup56.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_KaC1, Me.TOG_KpC1, Me.Separator37, Me.TOG_KaC2, Me.TOG_KpC2})
+        Me.RibbonGroup48.Controls.AddRange(New System.Windows.Forms.Control() {Me.ButtonGroup10, Me.CHK_Slope_Use, Me.LabelPerformGlobalStability, Me.RBTN_Slope_Options, Me.Separator42, Me.BTN_SLP_ANALYSIS_OPT, Me.BTN_SlopeSurfaceType})
+        Me.Ribbon_SLP_Draw.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_SLP_CENTER_OPT, Me.BTN_SLP_RAD_OPT, Me.TOG_SLOPE_Rsingle, Me.TOG_SLOPE_RADIUS_2P, Me.TOG_SLOPE_RECT, Me.TOG_Slope_PickCenter, Me.BTN_SLP_SUR_BLOCK, Me.TOG_SlopeDrawBlockPTS, Me.TOG_DrawUserSlope})
+        Me.RGROUP_DRAW_AUTO2.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_SLP_USERAUTOSTART, Me.TOG_SLP_DRAW_USERAUTOSTART})
+        Me.RibbonGroup20.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_CustomLayers, Me.DRP_SlopeOther, Me.TOG_SLOPE_CHAR_0, Me.TOG_SLOPE_CHAR_1, Me.TOG_SLOPE_CHAR_2, Me.TOG_SLOPE_CHAR_3, Me.TOG_SLOPE_CHAR_4, Me.TOG_SLOPE_CHAR_5})
+        Me.Ribbon_SlopeCode.Controls.AddRange(New System.Windows.Forms.Control() {Me.Panel11, Me.LAB_SlopeCode, Me.ButtonGroup12, Me.CHK_UseSlopeCode, Me.Label12, Me.Separator7, Me.BTN_SelectSlopeCode})
+        Me.RibbonGroup21.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_TableSoilNails, Me.Separator47, Me.BTN_RepositionNails, Me.btnAddNail, Me.btnAddNailGroup, Me.Separator48, Me.BTN_NailsActivate, Me.BTN_NailsDeactivate, Me.Separator49, Me.BTN_NailsErase})
+        Me.RibbonGroup22.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_ImportDXF, Me.BTN_CPT})
+        Me.Ribbon_SlopeCalculate.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_SlopeCalculate, Me.Separator52, Me.DROP_CF_Table, Me.NUM_ResultAxesZ})
+        Me.Ribbon_Scracth.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_OpenScratch})
+        Me.RibbonGroup24.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLT_Trench, Me.BTN_AnalyzeTrench})
+        Me.RibbonGroup25.Controls.AddRange(New System.Windows.Forms.Control() {Me.SplitButton1, Me.TOG_Draw_SoilReinforcement, Me.TOG_DrawSoilReinforcementGroup, Me.btnDrawSoilNailFace, Me.TogDrawSoilReinfOnWall, Me.TOG_TreatWallAsLagging, Me.BTN_DriveMSE})
+        Me.RibbonGroupMSE.Controls.AddRange(New System.Windows.Forms.Control() {Me.Tog_AddMSE, Me.SPLT_MSE_Options})
+        Me.RibbonGroup33MSE.Controls.AddRange(New System.Windows.Forms.Control() {Me.TXT_MSE_FS_GEO, Me.TXT_MSE_PHI_STR, Me.Separator161GR, Me.GRP_GRAV_ROT_FS, Me.DRP_MSE_Sliding, Me.DRP_MSE_BEARING, Me.TXT_ViewHeight})
+        Me.RibbonGroup10.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_SensitivityAnalysisOptions})
+        Me.RIB_sensitivityResults.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_FEM_PERFORM_C_PHI})
+        Me.RibbonGroup12.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_runSensitivity, Me.CBX_Sens_Variable})
+        Me.RGB_SiteMaster.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_Open_SiteMaster, Me.BTN_INCL_Add, Me.SPLT_TOPO, Me.SPLT_SurfaceElevations, Me.DRP_TOPO_DS_VIEW, Me.SPLT_BuildingDamageCost, Me.DRP_DAMAGE_COST_CONTOURS})
+        Me.RibbonGroup_INCL_Results.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_ShowDisplacements, Me.DRP_INCL_CONTOURS, Me.SPLT_SENSOR_RESULTS, Me.TOG_INCL_DISP_NONE, Me.TOG_INCL_DISP_POLAR, Me.TOG_INCL_DISP_TOP_VIEW, Me.SPLT_CONNECT_SENSOR, Me.TOG_UPDATE_SENSOR_CALC, Me.TOG_SENS_STRESSCHECK_MAX, Me.TOG_SENS_STRESSCHECK_GEO, Me.TOG_SENS_STRESSCHECK_STR, Me.BTN_ViewSensorsToBuildings, Me.BTN_AddSensorToExtStructreConnect})
+        Me.RibbonGroupTimeline.Controls.AddRange(New System.Windows.Forms.Control() {Me.Slide_Date, Me.BTN_AutoPlay, Me.CHK_UseTimeLine, Me.CBX_DisplacementType, Me.Panel27, Me.CBX_TimeInterval, Me.Panel28, Me.TXT_Wait, Me.PAN_TIMELINE, Me.Panel26, Me.LAB_DateStart2, Me.LAB_SelectedDate, Me.LAB_EndDate, Me.Label11BB, Me.SPLT_TimeLine})
+        Me.RibbonGroupMAP.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLT_MAP, Me.SPLT_BUILDINGS, Me.SPLT_Images, Me.SPLT_3D_WIZ, Me.BTN_ImportBuildingsFromDxf})
+        Me.RibbonGroupSUR.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_ImportSoils, Me.BTN_ExportSoilsBorings, Me.BTN_ImportUtilitiesShapeFile, Me.BTN_ImportSubwayLinesShapeFiles})
+        Me.RibbonGroup113DSUP.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_ADD_3DSTRUT, Me.TOG_ADD_3DANCHOR, Me.DRP_3D_DRAW, Me.DRP_Opt3D, Me.LAB_SUP_LEV, Me.CBX_SupportLevels, Me.Panel22, Me.BTN_OPTIMIZE_3DFRAME2})
+        Me.RibbonGroup11.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_3D_SPLIT, Me.BTN_3D_Refresh, Me.TOG_3D_SECTIONS, Me.BTN_ResetSurface3D_Anchors, Me.BTN_GEN_CONNECTIONS_3D, Me.BTN_DELETE_ALL_CONNECTIONS, Me.BTN_GenerateEndPlatesStruts, Me.BTN_ViewInHoloDeepEX, Me.BTN_GetHoloDeepEX, Me.TOG_BlackWhite3D, Me.BTN_3DExplode})
+        Me.RibbonGroup3DGEN.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_Calculate3D_Frames, Me.BTN_Refresh3Dsupports, Me.SPLT_CALC_3D, Me.TOG_SHOW_3DCOST, Me.Panel23_3D, Me.Panel12, Me.MNU_Gen3D})
+        Me.RibbonGroup32.Controls.AddRange(New System.Windows.Forms.Control() {Me.SplitButton2, Me.BTN_TUNNEL_SETTL_3D_OPTS, Me.BTN_TunnelCostOpts, Me.SPLT_UTIL_DAMAGE_CLASS, Me.SPLT_UTL_DAMAGE_COST, Me.SPLT_TRANSPORTATION, Me.SPLT_PointsOfInterest, Me.SPLT_TRANSPORT_RESULTS, Me.DRP_SETTLVIEW_OPT})
+        Me.RibbonGroup33STC.Controls.AddRange(New System.Windows.Forms.Control() {Me.DRP_DRAW_STONE_COL, Me.SPLT_BIM})
+        Me.RGB_TunnelsFS.Controls.AddRange(New System.Windows.Forms.Control() {Me.TXT_TBM_ConcretePHI, Me.TXT_FS_Panel_hanging, Me.TXT_FS_GasketTunnel, Me.SPLT_SUBWAY_OPTIMIZER, Me.DRP_Tunnel2D, Me.SPLT_TUNNEL_ANALYSIS_OPTS, Me.BTN_TUNNEL_SECTIONS, Me.TOG_DRAW_TUNNEL, Me.TOG_DRAW_TUNNEL_3D})
+        Me.RibbonGroup59.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLT_HDD_2D, Me.DRP_HYDFRAC_RES, Me.DRP_HDD_STRESS_CHECKS, Me.TOG_HDD_STR_INSTALL, Me.TOG_HDD_STR_OPER, Me.TOG_HDD_RES_AxialOper, Me.TOG_HDD_RES_Pallow})
+        Me.RibbonGroupFEM3D_OPTS.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLT_FEM3D_MODEL_OPT, Me.SPLT_FEM3D_STAGE_OPTS, Me.BTN_FEM_3D_Prestress})
+        Me.RibbonGroup33_FEM_VIEW.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_VIEW_3D_FEM, Me.Tool_Erase3, Me.BTN_TrainSections})
+        Me.RibbonGroup33.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_FEM3D_GEN_MESH, Me.SPLT_FEM3D_CALC, Me.DRP_FEM3D_Undrained, Me.SPLT_FEM3D_WAT, Me.BTN_FEM3D_SUMMARY, Me.BTN_FEM_STAGEALL})
+        Me.RibbonGroup3D_FEMRES.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLT_RES_FEM3D_SOIL, Me.SPLT_RES_FEM3D_SUPPORTS, Me.SplitButton3, Me.SPLT_RES_FEM3D_WALLS, Me.SPLT_FEM3D_HIDE, Me.DRP_RES_WATER3D, Me.DRP_CAP_PLAN_REACT, Me.DRP_FEM3D_soilcutsection, Me.SPLT_GIF_GENERATOR, Me.DRP_FEM3D_GIF})
+        Me.RibbonGroup33FEM3DSL.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLT_3D_SURFACES, Me.SPLT_3D_SOIL})
+        Me.RibbonGroup34UNDO.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_UNDO_DISABLE, Me.BTN_REFRESH_FEM3D, Me.DRP_3D_SURCHARGE, Me.DRP_Anchor3D_QUICK, Me.DRP_DRAW_3D_ELEMENTS, Me.TOG_FEMadjustWalers, Me.TOG_SELECT_SLAB3D_TIEDOWNS, Me.BTN_ADD_TIEDOWNS_SLAB3D, Me.BTN_ADD_PILES_GROUP_SLAB3D, Me.BTN_3D_WIZ_CATERPILLAR_SOE2})
+        Me.RibbonGroup34_AI_OPTS.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLIT_AI_EXC, Me.TOG_RES_AI_SHOW_DX_PREDICT, Me.TOG_GEN_AI_AllDesignSections, Me.TOG_GEN_AI_CalculateDS})
+        Me.RibbonGroup31.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLT_AI_CHAT, Me.SPLT_CALIBRATION_AI})
+        Me.RibbonGroup15.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_OpenExamplesClassic, Me.BTN_OpenExamplesNL, Me.BTN_OpenTheoryMan, Me.BTN_OpenDocsWeb, Me.BTN_WhatIsNew, Me.BTN_CheckUpdates, Me.BTN_Workshops, Me.BTN_VisitGeologismiki, Me.BTN_VisitPellavia, Me.BTN_OpenHelpManual, Me.BTN_Tutorials})
+        Me.RibbonGroup14.Controls.AddRange(New System.Windows.Forms.Control() {Me.Button2, Me.Button3, Me.CHK_IgnoreComments, Me.LAB_CommentsParatie, Me.ButtonGroup11})
+        Me.GRB_BatchOptions.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_PerformBatchTesting, Me.BTN_CompareBatchFiles, Me.btn_save_xml, Me.btnTestXMLopen, Me.BTN_PerformBatchTestingWithSave, Me.BTN_BatchForm})
         Me._PanelMain.Controls.AddRange(New System.Windows.Forms.Control() {Me.SplitContainerMain})
         Me.SplitContainerMain.Panel1.Controls.AddRange(New System.Windows.Forms.Control() {Me.TREE_ALL, Me.ToolStrip1})
         Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Tool_select, Me.Tool_Erase, Me.Tool_Split, Me.Tool_Tieback, Me.Tool_Strut, Me.Tool_Raker, Me.Tool_Slab, Me.Tool_FixedSupport, Me.Tool_Spring, Me.Tool_Surcharge, Me.Tool_PointLoad, Me.Tool_AddWallSurcharge, Me.Tool_AddWallLineLoad, Me.Tool_DrawLine, Me.Tool_Footing, Me.Tool_AddBldg, Me.Tool_Excavate, Me.Tool_Backfill, Me.Tool_AutoDesign})
@@ -2185,81 +2292,53 @@ Partial Class DeepMainElegant
         Me.CNTM_Tab.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripMenuItem1})
         Me.CNTM_Right.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.CNTM_R_Add, Me.CNTM_R_Del, Me.CNTM_R_Act, Me.CNTM_R_Deact})
         Me.CNTM_Sections.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.MNU_Sections_Edit, Me.MNU_Section_Add, Me.MNU_Section_DEL, Me.MNU_Section_VIEW, Me.Tool_DES_Support})
-        Me.PopupMenu1.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_EQ_Semirigid, Me.RBTM__EQ_RichardsShi, Me.RBTM_EQ_WoodAuto, Me.RBTM_EQ_User})
-        Me.PopupMenu2.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_EQ_PAR_Pervious, Me.RBTM_EQ_PAR_Impervious})
-        Me.PopupMenu3.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_Analysis_Conventional, Me.RBTM_Analysis_Paratie})
-        Me.PopupMenu6.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_Drained_Drained, Me.RBTM_Drained_Undrained, Me.RBTM_Drained_SelectUndrained})
-        Me.PopupMenu7.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_Water_Hydrostatic, Me.RBTM_Water_SimpleFlow, Me.RBTM_Water_Flownet, Me.RBTM_Water_UserMode})
+        Me.PopupMenu1.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_EQ_Semirigid, Me.RBTM__EQ_RichardsShi, Me.RBTM_EQ_WoodAuto, Me.RBTM_EQ_User, Me.RBTM_EQ_WoodManual, Me.RBTM_EQ_Mononobe, Me.RBTM_EQ_Rigid})
+        Me.PopupMenu2.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_EQ_PAR_Pervious, Me.RBTM_EQ_PAR_Impervious, Me.RBTM_EQ_PAR_Auto})
+        Me.PopupMenu3.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_Analysis_Conventional, Me.RBTM_Analysis_Paratie, Me.RBTM_Analysis_Both, Me.RBTM_Analysis_FEM, Me.RBTM_Analysis_FEM_LEM})
+        Me.PopupMenu6.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_Drained_Drained, Me.RBTM_Drained_Undrained, Me.RBTM_Drained_SelectUndrained, Me.RBTM_Drained_TOTALSTRESS})
+        Me.PopupMenu7.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_Water_Hydrostatic, Me.RBTM_Water_SimpleFlow, Me.RBTM_Water_Flownet, Me.RBTM_Water_UserMode, Me.RBTM_Water_BalanceThick, Me.RBTM_Water_Balance, Me.RBTM_Water_Transient, Me.RBTM_Water_UnconfinedFlow})
         Me.PopupMenu8.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_DR_D_No, Me.RBTM_DR_D_Coulomb})
-        Me.PopupMenu9.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_RES_D_Ignore, Me.RBTM_RES_D_Coulomb, Me.RBTM_RES_D_Caquot, Me.RBTM_RED_D_Lancellotta})
+        Me.PopupMenu9.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_RES_D_Ignore, Me.RBTM_RES_D_Coulomb, Me.RBTM_RES_D_Caquot, Me.RBTM_RED_D_Lancellotta, Me.RBTM_RES_D_DM72, Me.RBTM_RES_D_EC7, Me.RBTM_RES_D_EC7_Orr, Me.RBTM_RES_D_Coulomb_DAS})
         Me.PopupMenu10.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_DR_D_No2, Me.RBTM_DR_D_Coulomb2})
-        Me.PopupMenu11.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_RES_D_Ignore2, Me.RBTM_RES_D_Columb2, Me.RBTM_RES_D_Caquot2, Me.RBTM_RES_D_Lancellotta2})
-        Me.PopupMenu12.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_Drive_Ka, Me.RBTM_Drive_Ko, Me.RBTM_Drive_Peck, Me.RBTM_Drive_CustomTrap, Me.RBTM_Drive_FHWA, Me.RBTM_Drive_TwoStep, Me.RBTM_Drive_User})
+        Me.PopupMenu11.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_RES_D_Ignore2, Me.RBTM_RES_D_Columb2, Me.RBTM_RES_D_Caquot2, Me.RBTM_RES_D_Lancellotta2, Me.RBTM_RES_D2_DM72, Me.RBTM_RES_D_EC72, Me.RBTM_RES_D_EC7_Orr2, Me.RBTM_RES_D_Coulomb_DAS2})
+        Me.PopupMenu12.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_Drive_Ka, Me.RBTM_Drive_Ko, Me.RBTM_Drive_Peck, Me.RBTM_Drive_CustomTrap, Me.RBTM_Drive_FHWA, Me.RBTM_Drive_TwoStep, Me.RBTM_Drive_User, Me.RBTM_Drive_AdaptiveApparent, Me.RBTM_Drive_TwoStepUser, Me.RBTM_Drive_NYC_DEP, Me.BTN_Drive_KaKo, Me.BTN_Drive_GermanEAB, Me.BTN_Drive_AASHTO, Me.BTN_DriveCTA, Me.BTN_Drive_Schnabel1982, Me.BTN_Drive_WMATA})
         Me.PopupMenu13.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_SupportMode_Normal, Me.RBTM_SupportMode_Trib})
         Me.PopupMenu14.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_CANT_Free, Me.RBTM_CANT_Fixed})
-        Me.PopupMenu15.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_DR_Below_Normal, Me.RBTM_DR_Below_Zero, Me.RBTM_DR_Below_Ka})
-        Me.PopupMenu16.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_RES_Kp, Me.RBTM_RES_Ko, Me.RBTM_RES_KoMult, Me.RBTM_RES_KpDivide, Me.RBTM_Analysis_Both})
+        Me.PopupMenu15.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_DR_Below_Normal, Me.RBTM_DR_Below_Zero, Me.RBTM_DR_Below_Ka, Me.RBTM_DR_Below_UserSlopes, Me.BTN_BelowExcNYCDEP})
+        Me.PopupMenu16.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_RES_Kp, Me.RBTM_RES_Ko, Me.RBTM_RES_KoMult, Me.RBTM_RES_KpDivide})
         Me.PopupMenu17.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_WALL1_D_No, Me.RBTM_WALL1_D_PerCent, Me.RBTM_WALL1_D_SetD})
         Me.PopupMenu18.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_WALL2_D_No, Me.RBTM_WALL2_D_PerCent, Me.RBTM_WALL2_D_Set})
         Me.PopupMenu19.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_Change_Add, Me.RBTM_Change_EraseStageAll, Me.RBTM_Change_EraseAll})
-        Me.PopupMenu20.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_ALL_EC3_2007, Me.RBTM_ALL_ASD9, Me.RBTM_ALL_LRFD13th, Me.RBTM_ALL_Italian_UNI, Me.RBTM_ALL_BS_Steel, Me.RBTM_ALL_Other})
-        Me.PopupMenu21.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_CONC_E207, Me.RBTM_CONC_ACI2008, Me.RBTM_CONC_EC2_1993, Me.RBTM_CONC_ACI2002})
-        Me.PopupMenu22.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_Surface_Reset, Me.RBTM_Surface_LeftLevel, Me.RBTM_Surface_RightLevel, Me.RBTM_Surface_Table, Me.RBTM_Surface_LeftBench, Me.RBTM_Surface_LeftSlope, Me.RBTM_Surface_RightBench, Me.RBTM_Surface_RightSlope, Me.RBTM_ALLother_EC3_1993, Me.RBTM_ALLother_LRFD2nd, Me.RBTM_ALLother_LRFD2000, Me.RBTM_ALLother_AASHTO_ASD, Me.RBTM_ALLother_AASHTO_ULT00, Me.Separator12})
-        Me.PopupMenu23.Items.AddRange(New System.Windows.Forms.Control() {Me.RTB_Base, Me.RTB_AutoItalian, Me.RTB_AutoCanadian, Me.RTB_AutoToRock, Me.RTB_AutoToEL})
-        Me.RibbonGroupPanel46.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_Results_Cost, Me.RBTN_Results_Time, Me.RBTN_Results_Tables, Me.Panel7, Me.LAB_W_R, Me.LAB_W_C, Me.LAB_W_L, Me.Panel8, Me.Label2, Me.LAB_CenterEL, Me.Label8, Me.RBTN_Results_Settlement})
-        Me.PopupMenu24.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_STR_Standard_0, Me.RBTM_STR_Standard_1, Me.RBTM_STR_Standard_2})
-        Me.RibbonGroup1.Controls.AddRange(New System.Windows.Forms.Control() {Me.RDROP_Legend, Me.MNU_DIS_MOM_SHEAR, Me.MNU_DIS_PRESSURES, Me.RDROP_DisplayResults, Me.ButtonGroup3, Me.ButtonGroup4, Me.ButtonGroupSeismAx, Me.ButtonGroupSeismicAz, Me.ButtonGroup5, Me.LabelConventionalSeismic, Me.LabelMeshDelta, Me.ButtonGroup6, Me.LabelCopyFileInWD, Me.ButtonGroup7, Me.LabelCalculateCosts, Me.ButtonGroup8, Me.LabelEstimateProjSch, Me.ButtonGroupWallEmb, Me.LabelOptimizeWallEmb, Me.Separator29, Me.TOG_DisplayRatiosAsDiagrams, Me.RBTM_ALL_NTC_2008, Me.Separator30, Me.Separator31, Me.RBTM_CONC_NTC2008, Me.Separator32, Me.RBTM_EQ_PAR_Auto, Me.BTN_CloseProgram})
-        Me.PopupMenu26.Items.AddRange(New System.Windows.Forms.Control() {Me.MNU_LegendOn, Me.MNU_LegendOff, Me.MNU_DIS_M_Lines, Me.MNU_DIS_M_Shade})
+        Me.PopupMenu20.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_ALL_EC3_2007, Me.RBTM_ALL_ASD9, Me.RBTM_ALL_LRFD13th, Me.RBTM_ALL_Italian_UNI, Me.RBTM_ALL_BS_Steel, Me.RBTM_ALL_Other, Me.RBTM_ALL_NTC_2008, Me.RBTM_ALLother_EC3_1993, Me.RBTM_ALLother_LRFD2nd, Me.RBTM_ALLother_LRFD2000, Me.RBTM_ALLother_AASHTO_ASD, Me.RBTM_ALLother_AASHTO_ULT00})
+        Me.PopupMenu21.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_CONC_E207, Me.RBTM_CONC_ACI2008, Me.RBTM_CONC_EC2_1993, Me.RBTM_CONC_ACI2002, Me.RBTM_CONC_NTC2008, Me.RBTM_CONC_ITA2000_ULT, Me.RBTM_CONC_ITA2000_ALL})
+        Me.PopupMenu22.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_Surface_Reset, Me.RBTM_Surface_LeftLevel, Me.RBTM_Surface_RightLevel, Me.RBTM_Surface_Table, Me.RBTM_Surface_LeftBench, Me.RBTM_Surface_LeftSlope, Me.RBTM_Surface_RightBench, Me.RBTM_Surface_RightSlope, Me.Separator12})
+        Me.PopupMenu23.Items.AddRange(New System.Windows.Forms.Control() {Me.RTB_Base, Me.RTB_AutoItalian, Me.RTB_AutoCanadian, Me.RTB_AutoToRock, Me.RTB_AutoToEL, Me.RTB_AutoFHWA, Me.RTB_BS8081_1989, Me.RTB_AutoITA_EQ})
+        Me.PopupMenu24.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_STR_Standard_0, Me.RBTM_STR_Standard_1, Me.RBTM_STR_Standard_2, Me.RBTM_STR_Standard_3, Me.RBTM_STR_Standard_4, Me.RBTM_STR_Standard_5, Me.RBTM_STR_Standard_6, Me.RBTM_STR_Standard_1_CAN})
+        Me.PopupMenu26.Items.AddRange(New System.Windows.Forms.Control() {Me.MNU_LegendOn, Me.MNU_LegendOff})
         Me.PopupMenu27.Items.AddRange(New System.Windows.Forms.Control() {Me.MNU_DIS_PRESS_Lines, Me.MNU_DIS_PRESS_LinesArrows, Me.MNU_DIS_PRESS_Fill_Arrows, Me.MNU_DIS_PRESS_Fill})
-        Me.PopupMenu28.Items.AddRange(New System.Windows.Forms.Control() {Me.MNU_DIS_LeftRight, Me.MNU_DIS_Left, Me.MNU_DIS_Right, Me.MNU_DIS_Over})
-        Me.LST_Sections.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.ColumnHeader1, Me.ColumnHeader2, Me.ColumnHeader3, Me.ColumnHeader4})
-        Me.RibbonGroup6.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_WhatIsNew, Me.BTN_EditMaxPassivePressureLimit, Me.Separator33, Me.BTN_DoNotPerformWallSTR, Me.Separator34, Me.BTN_HighSeismicCriteria})
-        Me.RGROUP_PARATIE_FS.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_UseParatieConventionalFS, Me.BTN_recentFiles})
-        Me.RecentFilesPopup.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_OpenHelpManual})
-        Me.RibbonGroup14.Controls.AddRange(New System.Windows.Forms.Control() {Me.Button2, Me.Button3})
-        Me.GROUP_Cracking.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_UseLongTerm, Me.TXT_CrackLongTerm, Me.TXT_CrackShortTerm, Me.Separator35, Me.TOG_OptimizeWedge, Me.Separator36, Me.TOG_KaC1, Me.TOG_KpC1, Me.Separator37, Me.TOG_KaC2, Me.TOG_KpC2, Me.BTN_OpenDocsWeb, Me.BTN_VisitGeologismiki})
-        Me.RibbonGroup15.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_OpenExamplesClassic, Me.BTN_OpenExamplesNL, Me.ButtonGroup11, Me.CHK_IgnoreComments, Me.LAB_CommentsParatie, Me.BTN_OpenTheoryMan})
-        Me.RibbonTabPageOptimize.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup17, Me.RibbonGroup18, Me.Group_GEO_OPT, Me.RibbonGroup19})
-        Me.RibbonGroup17.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_DES_Support})
-        Me.RibbonGroup18.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_Redesign_Options, Me.BTN_WedgeOptions, Me.BTN_CustomLayers, Me.DRP_SlopeOther})
+        Me.PopupMenu28.Items.AddRange(New System.Windows.Forms.Control() {Me.MNU_DIS_LeftRight, Me.MNU_DIS_Left, Me.MNU_DIS_Right, Me.MNU_DIS_Over, Me.MNU_DIS_M_Lines, Me.MNU_DIS_M_Shade})
         Me.PopupMenu37.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_customLayers, Me.BTN_ResetCustomLayers, Me.TOG_DrawCustomLayerLine, Me.RBTN_SlopeShowALL})
         Me.PopupMenu38.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_SlopeArrows, Me.TOG_SlopeShowNormal, Me.TOG_SlopeShowWater, Me.TOG_SlopeShowShear, Me.TOG_SlopeShowSelected, Me.TOG_SlopeShowSliceVals, Me.TOG_SlopeShowInterslice, Me.TOG_SlopeShowCoord})
-        Me.Group_GEO_OPT.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_AutoDes_GEO_TB, Me.TOG_AutoDesignWall})
-        Me.RibbonSlope.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup48, Me.Ribbon_SLP_Draw, Me.RibbonGroup20, Me.Ribbon_SlopeCode, Me.RibbonGroup21, Me.RibbonGroup22, Me.RibbonGroup23, Me.Ribbon_SlopeCalculate, Me.Ribbon_Scracth, Me.RibbonGroup24})
-        Me.RibbonGroup48.Controls.AddRange(New System.Windows.Forms.Control() {Me.ButtonGroup10, Me.CHK_Slope_Use, Me.LabelPerformGlobalStability, Me.RBTN_Slope_Options, Me.Separator42, Me.BTN_SLP_ANALYSIS_OPT, Me.Separator39, Me.BTN_SlopeSurfaceType, Me.BTN_SLP_CENTER_OPT, Me.BTN_SLP_RAD_OPT, Me.Separator40, Me.TOG_SLOPE_Rsingle, Me.TOG_SLOPE_RADIUS_2P, Me.TOG_SLOPE_RECT, Me.TOG_DrawUserSlope, Me.TOG_SlopeDrawBlockPTS, Me.TOG_Slope_PickCenter})
-        Me.PopupMenu33.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_SLP_ANAL_MP, Me.TOG_SLP_ANAL_SPENCER, Me.TOG_StoreIntermediateSurfaces, Me.Separator41})
+        Me.PopupMenu33.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_SLP_ANAL_MP, Me.TOG_SLP_ANAL_SPENCER, Me.TOG_StoreIntermediateSurfaces, Me.Separator41, Me.TOG_SLP_ANAL_ORDINARY, Me.TOG_SLP_ANAL_BISHOP})
         Me.PopupMenu34.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_SLP_CENTER_RECT})
-        Me.PopupMenu35.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_SLP_SUR_CIRCULAR, Me.BTN_SLP_SUR_CIRC_ACTW, Me.BTN_SLP_SUR_CIRC_PASW, Me.BTN_SLP_SUR_CIRC_ACTPASW, Me.Button6, Me.BTN_SLP_SUR_USER, Me.BTN_SLP_CENTER_PT, Me.Separator44, Me.BTN_SLP_CENTER_RECT_REL, Me.BTN_SLP_CENTER_PT_REL})
-        Me.PopupMenu36.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_SLP_RAD_SINGLE, Me.BTN_SLP_RAD_2P, Me.BTN_SLP_RAD_2VAL})
-        Me.Ribbon_SLP_Draw.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_SLP_SUR_BLOCK})
-        Me.Ribbon_SlopeCode.Controls.AddRange(New System.Windows.Forms.Control() {Me.Panel11, Me.LAB_SlopeCode, Me.ButtonGroup12, Me.CHK_UseSlopeCode, Me.Label12, Me.Separator7, Me.BTN_SelectSlopeCode})
-        Me.PopupMenu29.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_SCODES_GEN_EUR07, Me.Separator22, Me.BTN_SCODES_GEN_DM08})
+        Me.PopupMenu35.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_SLP_SUR_CIRCULAR, Me.BTN_SLP_SUR_CIRC_ACTW, Me.BTN_SLP_SUR_CIRC_PASW, Me.BTN_SLP_SUR_CIRC_ACTPASW, Me.Button6, Me.BTN_SLP_SUR_USER, Me.BTN_SLP_CENTER_PT, Me.Separator44, Me.BTN_SLP_CENTER_RECT_REL, Me.BTN_SLP_CENTER_PT_REL, Me.BTN_SLP_CENTER_PT_LOW_SUPPORT, Me.BTN_SLP_CENTER_PT_LOW_SUPPORT_R})
+        Me.PopupMenu36.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_SLP_RAD_SINGLE, Me.BTN_SLP_RAD_2P, Me.BTN_SLP_RAD_2VAL, Me.TOG_SLP_RadiiWallBottom})
+        Me.PopupMenu29.Items.AddRange(New System.Windows.Forms.Control() {Me.Separator22})
         Me.PopupMenu39.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_NailsIncludeShear, Me.BTN_NailsIgnoreShear, Me.Separator46, Me.BTN_SoilNails_External, Me.BTN_SoilNails_Internal})
-        Me.RibbonGroup21.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_TableSoilNails, Me.Separator47, Me.BTN_RepositionNails, Me.btnAddNail, Me.btnAddNailGroup, Me.Separator48, Me.BTN_NailsActivate, Me.BTN_NailsDeactivate, Me.Separator49, Me.BTN_NailsErase})
-        Me.RibbonGroup22.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_ImportDXF, Me.BTN_CPT})
         Me.PopupMenu40.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_ImportGeologismiki, Me.BTN_ExtractCPTtoBorings, Me.Button4})
-        Me.RibbonGroup23.Controls.AddRange(New System.Windows.Forms.Control() {Me.DropSave, Me.DropOpen, Me.SPL_AdvancedNLoptions})
         Me.PopupMenu42.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_Save2, Me.BTN_Open2})
         Me.PopupMenu43.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_AdjustKoWithFR, Me.TOG_UseActualKaKPinParatie, Me.Separator51, Me.TOG_AllowSlaveTension})
-        Me.Ribbon_SlopeCalculate.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_SlopeCalculate, Me.Separator52, Me.btnWater, Me.DROP_CF_Table, Me.NUM_ResultAxesZ})
         Me.PopupMenu44.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_DrawGWT, Me.TOG_DrawPorePressureLine, Me.Separator53, Me.RBTN_Water_DefineUserPress, Me.Separator54, Me.TOG_UseWaterLiner, Me.BTN_IntegrityCheck, Me.Separator55, Me.TOG_FR_OnClays1, Me.Separator56, Me.TOG_FR_OnClays2})
         Me.PopupMenu4.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_CF_TAB_0, Me.TOG_CF_TAB_1, Me.TOG_CF_TAB_2, Me.TOG_CF_TAB_3, Me.Separator57, Me.TOG_CustomResultAxisPos})
-        Me.Ribbon_Scracth.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_OpenScratch, Me.Separator58, Me.BTN_SCODES_GEN_XP94, Me.Separator59, Me.BTN_SCODES_GEN_GR, Me.Separator60, Me.BTN_SCODES_GEN_DIN, Me.Separator61, Me.BTN_SCODES_GEN_AASHTO2010, Me.Separator62, Me.BTN_STRC_US_AASHTO, Me.Separator_SlopeType, Me.TOG_SLOPE_CHAR_0, Me.TOG_SLOPE_CHAR_1, Me.TOG_SLOPE_CHAR_2, Me.TOG_SLOPE_CHAR_3, Me.TOG_SLOPE_CHAR_4, Me.TOG_SLOPE_CHAR_5, Me.btnMoveUp, Me.btnMoveDown, Me.buttonAddBlankDS, Me.BTN_VisitPellavia})
-        Me.RibbonGroup24.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLT_Trench, Me.BTN_AnalyzeTrench})
-        Me.PopupMenu45.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_TrenchResults, Me.BTN_Trench_TableResults, Me.BTN_SaveAsVersion2011_1})
-        Me.RibbonTabPageMSE.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup25, Me.RibbonGroupMSE, Me.GRB_BatchOptions, Me.RibbonGroup26, Me.RibbonGroupFEM})
-        Me.RibbonGroup25.Controls.AddRange(New System.Windows.Forms.Control() {Me.SplitButton1, Me.TOG_Draw_SoilReinforcement, Me.TOG_DrawSoilReinforcementGroup, Me.btnDrawSoilNailFace})
+        Me.PopupMenu45.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_TrenchResults, Me.BTN_Trench_TableResults})
         Me.PopupMenu47.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_SoilR_PositionOnSurface, Me.BTN_SoilR_EraseAll})
-        Me.RibbonGroupMSE.Controls.AddRange(New System.Windows.Forms.Control() {Me.Tog_AddMSE, Me.SPLT_MSE_Options})
-        Me.PopupMenu48.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_EraseMSEwalls, Me.BTN_Tutorials})
-        Me.GRB_BatchOptions.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_PerformBatchTesting, Me.BTN_CompareBatchFiles, Me.Separator63, Me.Separator64, Me.btnToolExcavate2, Me.btnToolBackfill2, Me.Separator45, Me.DRP_ThrustMode, Me.DRP_ProblemType, Me.BTN_STR_MatChange2, Me.SPLT_ToeFS, Me.SPLT_Basal, Me.Panel2, Me.Panel1, Me.ButtonGroup9, Me.BTN_EstimateCost, Me.RBTN_EditBoring2, Me.SeparatorCPT, Me.SeparatorLoadAdvanced, Me.RBTN_ElasticLoadOoptions2, Me.editEditWall1, Me.btnEditWall2B, Me.RibbonDrop_WaterMode, Me.Separator76, Me.Separator78, Me.RDROP_AutoTB, Me.RibbonDrop_SCODE, Me.DRP_STAGES_DEL, Me.btnSoilTypes2, Me.BTN_SoilChangeCommands, Me.Separator80, Me.DropDown2, Me.Separator3, Me.BTN_WaleSections, Me.TOG_ADD_3DSTRUT, Me.BTN_Calculate3D_Frames, Me.BTN_Refresh3Dsupports, Me.TOG_ADD_3DANCHOR, Me.SPL_CodeOptions, Me.RibbonDrop_DR_BelowSub})
-        Me.GRB_BatchOptions.Controls.AddRange(New System.Windows.Forms.Control() {Me.DRP_BEAM_LEM})
+        Me.PopupMenu48.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_EraseMSEwalls})
         Me.PopupMenu49.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_ThrustAuto, Me.BTN_Thrust_Man0, Me.BTN_Thrust_Man1})
-        Me.PopupMenu50.Items.AddRange(New System.Windows.Forms.Control() {Me.btnMaterialConcrete, Me.btnReinforcementSteel, Me.btnSteel, Me.Separator65, Me.btnMaterialUser, Me.btnMaterialTimber})
+        Me.PopupMenu50.Items.AddRange(New System.Windows.Forms.Control() {Me.Separator65})
         Me.PopupMenu51.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_ProblemType_Auto, Me.TOG_ProblemType_0, Me.TOG_ProblemType_1, Me.TOG_ProblemType_3, Me.Separator66, Me.BTN_LinkDS, Me.TOG_ProblemType_2})
         Me.PopupMenu52.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_Edit_STRmatChanges, Me.BTN_STRmatChange_Erase, Me.BTN_STRmatChange_EraseAll})
         Me.PopupMenu53.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_ToeFS_passive, Me.TOG_ToeFS_Rotation, Me.TOG_ToeFS_Length})
-        Me.PopupMenu54.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_BasalFS, Me.btnAddWallSurcharge2, Me.btnAddWallLineLoad2, Me.Separator75, Me.btnDrawMoment2, Me.btnAddPrescribed2, Me.Separator77, Me.btnAddBuilding2, Me.btnDrawFooting2, Me.btnAdd3Dsurcharge})
+        Me.PopupMenu54.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_BasalFS})
         Me.Panel6.Controls.AddRange(New System.Windows.Forms.Control() {Me.TabGeneral})
         Me.TabGeneral.TabPages.AddRange(New System.Windows.Forms.TabPage() {Me.TabPage1, Me.TAB_TREEVIEW, Me.Tab3D})
         Me.TabPage1.Controls.AddRange(New System.Windows.Forms.Control() {Me.GRB_LowerViewDraw})
@@ -2268,104 +2347,74 @@ Partial Class DeepMainElegant
         Me.CNTM_WallOptions.Items.AddRange(New System.Windows.Forms.Control() {Me.btn_Draw_Wall_Element_Left, Me.btn_Draw_Wall_Element_Right})
         Me.PopupMenu58.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_AddLeftWallBeam})
         Me.PopupMenu59.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_AddRightWallbeam, Me.Separator1, Me.BTN_EditLoadCombs, Me.BTN_LoadCombAssign})
-        Me.PopupMenu5.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_SCODE_None, Me.Separator9, Me.BTN_SelectSoilCode, Me.Separator20, Me.RBTM_SCODE_EUR1, Me.RBTM_SCODE_EUR2, Me.Separator10, Me.RBTM_SCODE_ITA1, Me.RBTM_SCODE_ITA2, Me.RBTM_SCODE_ITA3, Me.RBTM_SCODE_ITA5, Me.Separator11, Me.RBTM_SCODE_UseMulti, Me.Separator21, Me.BTN_CurrentSoilCodeSettings, Me.BTN_SCODES_GEN_PEN_DOT, Me.Separator79, Me.BTN_OptimizeAll, Me.BTN_ImportABIM, Me.RBTN_Hoop_Force, Me.RBTM_STR_Standard_4, Me.BTN_SaveAsVersion2012, Me.BTN_StageCalculations})
+        Me.PopupMenu5.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_SCODE_None, Me.Separator9, Me.BTN_SelectSoilCode, Me.Separator20, Me.RBTM_SCODE_EUR1, Me.RBTM_SCODE_EUR2, Me.Separator10, Me.RBTM_SCODE_ITA1, Me.RBTM_SCODE_ITA2, Me.RBTM_SCODE_ITA3, Me.RBTM_SCODE_ITA5, Me.Separator11, Me.RBTM_SCODE_UseMulti, Me.Separator21, Me.BTN_CurrentSoilCodeSettings, Me.BTN_SCODES_GEN_PEN_DOT, Me.Separator79, Me.BTN_SCODES_GEN_EUR07, Me.BTN_SCODES_GEN_DM08, Me.BTN_SCODES_GEN_XP94, Me.BTN_SCODES_GEN_GR, Me.BTN_SCODES_GEN_DIN, Me.BTN_SCODES_GEN_AASHTO2010, Me.BTN_SCODES_GEN_BS_6349, Me.BTN_SCODES_BS_97_ACCIDENTAL, Me.BTN_SCODES_GEN_BS_EC7, Me.BTN_SCODES_GEN_BS_EC7_DA1_AND_ACCIDENTAL, Me.BTN_SCODES_GEN_AASHTO9TH_EXTEND, Me.BTN_SCODES_PAS8610_2016, Me.BTN_SCODES_AREAMA_2019, Me.BTN_SCODES_ASCE7_22_LRFD, Me.BTN_SCODES_AASHTO9TH_SEPARATEWIND, Me.BTN_SCODES_GEN_EUR_DA1})
         Me.PopupMenu60.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_Stage_Delete, Me.BTN_Stage_Insert, Me.BTN_Stage_Copy, Me.BTN_Stage_Paste})
-        Me.PopupMenu61.Items.AddRange(New System.Windows.Forms.Control() {Me.Separator83, Me.BTN_EditWall2, Me.Separator82, Me.BTN_EditTiebacks2, Me.BTN_EditStruts2, Me.BTN_EditSlabs2, Me.BTN_EditHelical2, Me.BTN_EditWales2, Me.Separator81, Me.BTN_EditMaterials2, Me.Separator2, Me.BTN_SLP_SUR_AUTO})
+        Me.PopupMenu61.Items.AddRange(New System.Windows.Forms.Control() {Me.Separator83, Me.BTN_EditWall2, Me.Separator82, Me.BTN_EditTiebacks2, Me.BTN_EditStruts2, Me.BTN_EditSlabs2, Me.BTN_EditHelical2, Me.BTN_EditWales2, Me.Separator81, Me.BTN_EditMaterials2, Me.Separator2, Me.BTN_SLP_SUR_AUTO, Me.btnMaterialConcrete, Me.btnReinforcementSteel, Me.btnSteel, Me.btnMaterialUser, Me.btnMaterialTimber, Me.BTN_WaleSections, Me.BTN_HydWaleSections})
         Me.Tab3D.Controls.AddRange(New System.Windows.Forms.Control() {Me.TREE_3D, Me.GRB_3DWiz})
-        Me.PopupMenu62.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_BlackWhite3D, Me.BTN_3DExplode, Me.BTN_StartSettings, Me.BTN_SCODES_GEN_CALTRANS_12, Me.Button5, Me.Separator8, Me.BTN_SCODES_GEN_CALTRANS_12_MOD, Me.Separator50, Me.Separator84, Me.Separator38})
-        Me.PopupMenu63.Items.AddRange(New System.Windows.Forms.Control() {Me.Separator85, Me.BTN_LEM_Blum, Me.BTN_LEM_FHWA, Me.BTN_LEM_SIMPLE_SPAN_NEG, Me.BTN_WALL_NEG_MOMENT, Me.RBTM_Drive_AdaptiveApparent})
-        Me.RibbonGroup26.Controls.AddRange(New System.Windows.Forms.Control() {Me.Separator86, Me.Separator87, Me.BTN_IgnorePassiveOverDepth, Me.RBTN_Kp_USER, Me.BTN_Resist_PassiveSlope, Me.Separator89, Me.Separator88, Me.TOG_3D_SPLIT, Me.BTN_3D_Refresh, Me.TOG_HideWallElementResults, Me.TOG_ShowTiebackDims, Me.TOG_ShearStrength, Me.Separator91, Me.Separator90, Me.BTN_LEM_CT_SHORING_MANUAL, Me.RBTM_DR_Below_UserSlopes, Me.Separator92, Me.BTN_DR_UserPressureBelowGrade_Edit, Me.Separator93, Me.Separator94, Me.BTN_CALTRANS_SETTINGS, Me.SPLT_TEST_ActiveWedges, Me.BTN_DXF, Me.DRP_EQ_Mode_TwoWalls, Me.SPLT_NL_Arching, Me.PAN_WALL_DELTA_DRIVE1, Me.RTXT_Wall1_Ddrive, Me.PAN_WALL_DELTA_DRIVE2, Me.RTXT_Wall2_Drive, Me.LAB_WALL1_DELTA, Me.LAB_WALL2_DELTA, Me.Separator97, Me.TOG_UseRowesMethod, Me.SPLT_THRUST, Me.TXT_ToeMinFS_CANT, Me.BTN_HydWaleSections, Me.BTN_DRIVE_KaMULT, Me.Separator102, Me.RBTM_Water_BalanceThick, Me.Separator103})
-        Me.RibbonGroup26.Controls.AddRange(New System.Windows.Forms.Control() {Me.Separator104, Me.RBTM_Drained_TOTALSTRESS, Me.Separator105, Me.TOG_NetWaterPressures, Me.TOG_SLP_ANAL_ORDINARY, Me.RBTN_Results_ShTotal, Me.Separator106, Me.BTN_SLP_CENTER_PT_LOW_SUPPORT, Me.BTN_SLP_CENTER_PT_LOW_SUPPORT_R, Me.SPLT_TIEBACK_STR_MODE, Me.TOG_Speech, Me.BTN_Drive_GermanEAB, Me.SPL_BORING_SHOW, Me.Panel13, Me.Panel14, Me.Panel15, Me.Panel16, Me.Panel17})
+        Me.PopupMenu62.Items.AddRange(New System.Windows.Forms.Control() {Me.Button5, Me.Separator8, Me.Separator50, Me.Separator84, Me.Separator38})
+        Me.PopupMenu63.Items.AddRange(New System.Windows.Forms.Control() {Me.Separator85, Me.BTN_LEM_Blum, Me.BTN_LEM_FHWA, Me.BTN_LEM_SIMPLE_SPAN_NEG, Me.BTN_WALL_NEG_MOMENT, Me.BTN_LEM_CT_SHORING_MANUAL})
         Me.PopupMenu64.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_ActiveSearch2, Me.BTN_Test_AutoSearchPressures, Me.BTN_AutoThrustOptions, Me.BTN_PassiveSearch2, Me.Separator71, Me.TOG_Show_Ka_Kp_Searches})
         Me.PopupMenu65.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_EQ_2_AUTO, Me.TOG_EQ_2_LEFT, Me.TOG_EQ_2RIGHT})
         Me.PopupMenu66.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_NL_ARCH_YES, Me.TOG_NL_ARCH_NO, Me.Separator95, Me.TOG_WallDeltaDifferentDrive1, Me.TOG_WallDeltaDifferentDrive2, Me.Separator96})
-        Me.PopupMenu67.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_THRUST_AUTO, Me.TOG_THRUST_MANUAL, Me.TOG_THRUST_USER, Me.RBTM_STR_Standard_5, Me.BTN_DXF2, Me.BTN_TEST_ACTIVE_CUSTOM, Me.Separator98, Me.BTN_SheetPileCorrosion, Me.TOG_SLOPE_AUTO_SETLEFT, Me.TOG_SLOPE_AUTO_SETRIGHT, Me.BTN_HydStruts, Me.BTN_Drive_KaKo, Me.RBTM_Water_Balance, Me.BTN_CODEMODE_ASD1989, Me.BTN_TEST_PASSIVE_CUSTOM, Me.RBTN_Results_SHapparent, Me.Separator99, Me.TOG_Drive_Use3D, Me.BTN_3D_PressureSearchOptions, Me.Separator100, Me.TOG_3D_PassWedge, Me.Separator101, Me.TOG_UpdateSu})
-        Me.GRB_3DWiz.Controls.AddRange(New System.Windows.Forms.Control() {Me.ButtonGenerateTriangles, Me.ButtonGenerateHoloLink, Me.PAN_SPEECH})
-        Me.PopupMenu68.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_TB_STR_DEFAULT, Me.TOG_TB_STR_Custom, Me.TOG_TB_STR_CODE, Me.TOG_ShowSPT, Me.Separator74, Me.BTN_Est_FromSPT, Me.RBTM_STR_Standard_6, Me.TOG_FS_embed_Circ, Me.BTN_Settle3D, Me.BTN_DamageSettings})
+        Me.PopupMenu67.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_THRUST_AUTO, Me.TOG_THRUST_MANUAL, Me.TOG_THRUST_USER, Me.BTN_DXF2, Me.BTN_TEST_ACTIVE_CUSTOM, Me.Separator98, Me.BTN_SheetPileCorrosion, Me.TOG_SLOPE_AUTO_SETLEFT, Me.TOG_SLOPE_AUTO_SETRIGHT, Me.BTN_HydStruts, Me.BTN_TEST_PASSIVE_CUSTOM, Me.Separator99, Me.TOG_Drive_Use3D, Me.BTN_3D_PressureSearchOptions, Me.Separator100, Me.TOG_3D_PassWedge, Me.Separator101, Me.TOG_UpdateSu})
+        Me.GRB_3DWiz.Controls.AddRange(New System.Windows.Forms.Control() {Me.ButtonGenerateTriangles, Me.ButtonGenerateHoloLink})
+        Me.PopupMenu68.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_TB_STR_DEFAULT, Me.TOG_TB_STR_Custom, Me.TOG_TB_STR_CODE, Me.TOG_ShowSPT, Me.Separator74, Me.BTN_Est_FromSPT, Me.TOG_FS_embed_Circ, Me.BTN_Settle3D, Me.BTN_DamageSettings})
         Me.PAN_SPEECH.Controls.AddRange(New System.Windows.Forms.Control() {Me.TXT_Speech, Me.Panel21})
-        Me.PopupMenu46.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_BOR_EXACT, Me.BTN_BOR_SIDE, Me.BTN_BOR_SIDE_TABLE, Me.BTN_GenHoloItems, Me.TOG_CNmethodStiffness})
-        Me.RibbonGroupFEM.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_FEM_Uwater, Me.TOG_FEM_WaterH, Me.TOG_FEM_SVT, Me.TOG_FEM_SVE, Me.TOG_FEM_MESH, Me.TOG_FEM_ShE, Me.TOG_FEM_SHEAR, Me.TOG_FEM_DX, Me.TOG_FEM_DZ, Me.SeparatorFEM, Me.RBTM_Analysis_FEM, Me.RBTM_Analysis_FEM_LEM, Me.Separator107, Me.TOG_TOE_FS_UseTipResistance, Me.BTN_OPT_SUPPORT_LOCATIONS, Me.RBTM_RES_D_DM72, Me.RBTM_RES_D2_DM72, Me.Separator108, Me.TOG_FS_TIP_WEDGE, Me.TOG_FE_DEFORMED_MESH, Me.TOG_FE_YIELD_POINTS, Me.BTN_CheckUpdates, Me.RBTM_STR_Standard_1_CAN, Me.SeparatorDM, Me.BTN_ImpactLoads, Me.BTN_ViewInHoloDeepEX, Me.BTN_GetHoloDeepEX, Me.TOG_3D_SECTIONS, Me.Separator109, Me.TOG_EQ_ActiveCFS, Me.TOG_SLP_USERAUTOSTART, Me.TOG_SLP_DRAW_USERAUTOSTART, Me.TOG_EQ_MO_TO_ROCK, Me.BTN_MinDrivingPressures, Me.DRP_3D_DRAW, Me.MNU_UseRightWall, Me.Panel20, Me.CBX_PileAnalysisProfile, Me.BTN_EditPileAnalysisProfile, Me.Separator111})
-        Me.RibbonGroupFEM.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_ResetSurface3D_Anchors, Me.Separator112, Me.BTN_FEM_OPT, Me.Separator113, Me.TOG_FS_ROT_NETMETHOD, Me.Separator114, Me.Separator115, Me.BTN_PassiveSofteningOpt, Me.TOG_ADD_TRAIN_LOAD, Me.TOG_FEM_Uexcess, Me.Separator116, Me.BTN_EditBearingPlates, Me.BTN_SteppedWalls_Opt, Me.Separator117, Me.BTN_RollerLoads, Me.BTN_FEM_STAGE_OPTIONS, Me.DRP_Opt3D, Me.SPLT_CPT, Me.SPLT_STATISTICAL_RES, Me.BTN_SOIL_EST_MAP_DOWN, Me.BTN_SOIL_EST_MAP_UP, Me.Separator132_P, Me.RBTM_RES_D_EC7, Me.RBTM_RES_D_EC7_Orr, Me.Separator132bb, Me.RBTM_RES_D_EC72, Me.RBTM_RES_D_EC7_Orr2, Me.BTN_MODS, Me.BTN_Drive_AASHTO, Me.DRP_FEM_Arrows, Me.SPLT_BEARING_CAP, Me.TXT_FS_Shaft, Me.TXT_FS_Bearing, Me.Separator136, Me.TOG_UTL_CONTOURS_NO, Me.BTN_TUNNEL_SECTIONS, Me.Separator137, Me.TOG_DRAW_TUNNEL, Me.TOG_DRAW_TUNNEL_3D, Me.BTN_GEN_CONNECTIONS_3D})
-        Me.RibbonGroupFEM.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_DriveCTA, Me.Separator138, Me.TOG_EnableMultiThread, Me.BTN_Cancel, Me.BTN_GenerateEndPlatesStruts, Me.btn_save_xml, Me.btnTestXMLopen})
+        Me.PopupMenu46.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_BOR_EXACT, Me.BTN_BOR_SIDE, Me.BTN_BOR_SIDE_TABLE, Me.BTN_GenHoloItems})
         Me.CNTM_Right_3D.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.CNTM_R3D_ADD, Me.CNTM_R3D_DELETE, Me.CNTM_R3D_ACT, Me.CNTM_R3D_DEACT, Me.CNTM_R3D_Act_FromThisStage, Me.CNTM_R3D_DeactUpToStage, Me.MNU_Sections_AddAsNew, Me.AddAsNewSectionToolStripMenuItem, Me.CopySectionToolStripMenuItem, Me.PasteSectionToolStripMenuItem})
-        Me.PopupMenu69.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_DRAW_3D_WALESTRUTCONFIG, Me.TOG_DRAW_3D_PERIMETER, Me.TOG_3D_SNAP, Me.BTN_Calc3D_Settings, Me.BTN_Drive_WMATA, Me.Separator110, Me.BTN_LEM_WMATA})
+        Me.PopupMenu69.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_DRAW_3D_WALESTRUTCONFIG, Me.TOG_DRAW_3D_PERIMETER, Me.TOG_3D_SNAP, Me.BTN_Calc3D_Settings, Me.Separator110, Me.BTN_LEM_WMATA})
         Me.PopupMenu70.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_ADD_WALLRIGHT, Me.BTN_DELETE_WALL_RIGHT})
-        Me.PopupMenu71.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_OptSTRUTS3D_Exist, Me.Separator118, Me.BTN_Move3Dlevel, Me.Separator119, Me.BTN_3D_RENAME_STRUTS_WALERS, Me.Separator120, Me.BTN_3D_ActivatePreviousStage, Me.BTN_3D_DeactivatePreviousStage, Me.Separator121, Me.BTN_3D_ActivateNextStage, Me.BTN_3D_DeactNextStage, Me.Separator122, Me.Separator123, Me.BTN_3D_DeactivateCurrentStage, Me.BTN_3D_ActivateCurrentStage, Me.Separator3DaddDel, Me.BTN_3D_AddNewSupportLevel, Me.RBTM_Drive_TwoStepUser, Me.RBTM_Drive_NYC_DEP, Me.BTN_BelowExcNYCDEP, Me.BTN_TimberStrutSections, Me.BTN_TimberWaleSections, Me.Separator124, Me.TOG_Wall1_General, Me.TOG_Wall1_Temporary, Me.TOG_Wall1_Permanent, Me.Separator125, Me.TOG_Wall2_General, Me.TOG_Wall2_Temporary, Me.TOG_Wall2_Permanent, Me.Separator126, Me.BTN_Duration, Me.TOG_PartialConsolidation, Me.TOG_DrawTiedown, Me.TOG_DrawPinColumn, Me.TOG_DrawSlabElem, Me.ToggleButton1, Me.TOG_DrawPileElem, Me.RTB_AutoITA_EQ, Me.TOG_CANT_CALTRANS})
-        Me.PopupMenu71.Items.AddRange(New System.Windows.Forms.Control() {Me.Separator127, Me.TOG_DrawWallSegment3D, Me.TOG_DrawWaler3DonWallSeg, Me.BTN_AdvancedSoilEstimation, Me.BTN_ViewStatSoil})
+        Me.PopupMenu71.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_OptSTRUTS3D_Exist, Me.Separator118, Me.BTN_Move3Dlevel, Me.Separator119, Me.BTN_3D_RENAME_STRUTS_WALERS, Me.Separator120, Me.BTN_3D_ActivatePreviousStage, Me.BTN_3D_DeactivatePreviousStage, Me.Separator121, Me.BTN_3D_ActivateNextStage, Me.BTN_3D_DeactNextStage, Me.Separator122, Me.Separator123, Me.BTN_3D_DeactivateCurrentStage, Me.BTN_3D_ActivateCurrentStage, Me.Separator3DaddDel, Me.BTN_3D_AddNewSupportLevel, Me.BTN_TimberStrutSections, Me.BTN_TimberWaleSections, Me.Separator124, Me.TOG_Wall1_General, Me.TOG_Wall1_Temporary, Me.TOG_Wall1_Permanent, Me.Separator125, Me.TOG_Wall2_General, Me.TOG_Wall2_Temporary, Me.TOG_Wall2_Permanent, Me.Separator126, Me.TOG_PartialConsolidation, Me.TOG_DrawTiedown, Me.TOG_DrawPinColumn, Me.TOG_DrawSlabElem, Me.ToggleButton1, Me.TOG_DrawPileElem, Me.TOG_CANT_CALTRANS, Me.Separator127, Me.TOG_DrawWallSegment3D, Me.TOG_DrawWaler3DonWallSeg, Me.BTN_AdvancedSoilEstimation, Me.BTN_ViewStatSoil})
         Me.PopupMenu72.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_CPT_qt2, Me.TOG_CPT_SBTn2, Me.TOG_CPT_fs2, Me.TOG_CPT_u22})
         Me.PopupMenu73.Items.AddRange(New System.Windows.Forms.Control() {Me.Separator128, Me.TOG_EST_DENSITY, Me.TOG_EST_FRICTION, Me.TOG_EST_Su, Me.TOG_EST_E, Me.Separator129, Me.TOG_EST_ShowPTvals, Me.TOG_EST_SHOW_LEGEND, Me.TOG_EST_DR, Me.TOG_EST_e50, Me.TOG_EST_Kreese, Me.TOG_OCR_EST, Me.TOG_EST_BONDS, Me.BTN_SOILEST_PLAN, Me.Separator130, Me.BTN_Atterberg_limits, Me.Separator131, Me.TOG_Show_AtterbergLimits, Me.BTN_OCR_TESTS, Me.TOG_Show_OCR_Tests, Me.TOG_TestsTableView})
-        Me.PopupMenu74.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_FEM_DISP_NO_ARROWS, Me.TOG_FEM_DISP_COMB, Me.TOG_FEM_DISP_DX, Me.TOG_FEM_DISP_DZ, Me.Separator132, Me.TOG_FEM_DISP_ARROWS_SHOWVALS, Me.RTB_AutoFHWA, Me.RTB_BS8081_1989, Me.BTN_AASHTO_GSBTW2, Me.BTN_AASHTO_GFRP2, Me.Separator133, Me.Separator134, Me.BTN_WaveOptions, Me.RBTN_Results_WavePressures, Me.BTN_WAVE_OPTS, Me.BTN_InsertWallOnLeft, Me.BTN_SCODES_GEN_BS_6349, Me.TOG_TIDAL})
+        Me.PopupMenu74.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_FEM_DISP_NO_ARROWS, Me.TOG_FEM_DISP_COMB, Me.TOG_FEM_DISP_DX, Me.TOG_FEM_DISP_DZ, Me.Separator132, Me.TOG_FEM_DISP_ARROWS_SHOWVALS, Me.BTN_AASHTO_GSBTW2, Me.BTN_AASHTO_GFRP2, Me.Separator133, Me.Separator134, Me.BTN_WaveOptions, Me.RBTN_Results_WavePressures, Me.BTN_WAVE_OPTS, Me.BTN_InsertWallOnLeft, Me.TOG_TIDAL})
         Me.PopupMenu75.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_BC_Vesic_1973, Me.TOG_BC_Meyerhoff_1963, Me.TOG_BC_HANSEN_1970, Me.TOG_BC_EC7, Me.TOG_ADD_RAKER_PILE, Me.Separator135, Me.TOG_DAMAGE_COST_DO_NOT_PERFORM})
-        Me.TabSensitivity.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup10, Me.RIB_sensitivityResults, Me.RibbonGroup12})
-        Me.RibbonGroup10.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_SensitivityAnalysisOptions})
-        Me.RibbonGroup12.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_runSensitivity, Me.CBX_Sens_Variable, Me.TOG_FEM_PERFORM_C_PHI, Me.DRP_FE_SEC})
         Me.PopupMenu76.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_DRAW_FE_SECTION, Me.TOG_FE_SECTIONS_HIDE, Me.BTN_SOE_FOOTINGS_NL, Me.TOG_DRAW_SOILZONE, Me.Separator140, Me.BTN_SOILZONES_ERASE})
-        Me.TabMonitoring.Controls.AddRange(New System.Windows.Forms.Control() {Me.RGB_SiteMaster, Me.RibbonGroup_INCL_Results, Me.RibbonGroupTimeline})
-        Me.RGB_SiteMaster.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_Open_SiteMaster, Me.BTN_INCL_Add})
-        Me.RibbonGroup_INCL_Results.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_ShowDisplacements})
-        Me.RibbonGroupTimeline.Controls.AddRange(New System.Windows.Forms.Control() {Me.Slide_Date, Me.BTN_AutoPlay, Me.CHK_UseTimeLine, Me.CBX_DisplacementType, Me.Panel27, Me.CBX_TimeInterval, Me.Panel28, Me.TXT_Wait, Me.Separator141, Me.DRP_INCL_CONTOURS, Me.SPLT_SENSOR_RESULTS, Me.Separator142b, Me.Separator142C, Me.TOG_INCL_DISP_NONE, Me.TOG_INCL_DISP_POLAR, Me.TOG_INCL_DISP_TOP_VIEW, Me.SPLT_CONNECT_SENSOR, Me.PAN_TIMELINE, Me.Panel26, Me.LAB_EndDate, Me.LAB_SelectedDate, Me.Label11BB, Me.LAB_DateStart2, Me.TOG_UPDATE_SENSOR_CALC, Me.Separator143B, Me.Separator143c, Me.TOG_SENS_STRESSCHECK_MAX, Me.TOG_SENS_STRESSCHECK_GEO, Me.TOG_SENS_STRESSCHECK_STR, Me.Separator143_DD, Me.BTN_ViewSensorsToBuildings, Me.BTN_AddSensorToExtStructreConnect, Me.SPLT_TOPO, Me.SPLT_TimeLine, Me.SPLT_SurfaceElevations, Me.DRP_TOPO_DS_VIEW, Me.SPLT_BuildingDamageCost, Me.DRP_DAMAGE_COST_CONTOURS, Me.SPLT_3D_WIZ})
         Me.PopupMenu77.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_INCL_CONT_NONE, Me.TOG_INCL_CONT_POLAR, Me.TOG_INCL_CONT_X, Me.TOG_INCL_CONT_Y})
         Me.PopupMenu78.Items.AddRange(New System.Windows.Forms.Control() {Me.Separator1423, Me.BTN_SensorConnectToSup, Me.Separator142})
         Me.PopupMenu79.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_VIEW_BUILDING_ALERT_STATUS, Me.Separator1433, Me.BTN_InclMomentList, Me.TOG_InclMomentCalc, Me.TOG_InclinoMoment_ShowM, Me.TOG_InclinoMoment_ShowDX, Me.BTN_PassInclToStage, Me.Separator143, Me.TOG_InclinometerStageSelectDX, Me.TOG_INCL_SHOW_FITTEDDX, Me.TOG_SHOW_INCL_STAGE_MOMENT, Me.BTN_StageInclinoManualEdit})
         Me.PopupMenu80.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_TOPO_ImportUpdatePTS, Me.BTN_SensorSummaryTable})
-        Me.PopupMenu81.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_EditTimeLineEvents, Me.BTN_EraseAllTimeLineEvents, Me.Separator144V, Me.BTN_CTIME_SHOW_ALL, Me.BTN_CTIME_SHOW_STAGE, Me.Separator144VV, Me.TOG_CTIME_ANCHORS, Me.TOG_CTIME_STRUTS, Me.TOG_CTIME_WALLS, Me.Separator144re, Me.BTN_TopoTemplatesEdit, Me.BTN_SaveSiteMasterProject, Me.Sep144, Me.BTN_SLOPE_CUSTOM_STAGE, Me.BTN_SlopeDoNotUseCustom, Me.BTN_ImportDeep2D, Me.BTN_Drive_Schnabel1982, Me.Separator1440, Me.TOG_Tunnel_Settlement, Me.TOG_Tunnel_Settlement_Consolidation, Me.Separator144})
+        Me.PopupMenu81.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_EditTimeLineEvents, Me.BTN_EraseAllTimeLineEvents, Me.Separator144V, Me.BTN_CTIME_SHOW_ALL, Me.BTN_CTIME_SHOW_STAGE, Me.Separator144VV, Me.TOG_CTIME_ANCHORS, Me.TOG_CTIME_STRUTS, Me.TOG_CTIME_WALLS, Me.Separator144re, Me.BTN_TopoTemplatesEdit, Me.BTN_SaveSiteMasterProject, Me.Sep144, Me.BTN_SLOPE_CUSTOM_STAGE, Me.BTN_SlopeDoNotUseCustom, Me.BTN_ImportDeep2D, Me.Separator1440, Me.TOG_Tunnel_Settlement, Me.TOG_Tunnel_Settlement_Consolidation, Me.Separator144})
         Me.PopupMenu82.Items.AddRange(New System.Windows.Forms.Control() {Me.Separator145a, Me.TOG_SURFACEEL_DO_NOTSHOW, Me.TOG_SURFACEEL_SHADED_CONTOURS, Me.TOG_SURFACEEL_CONTOURS_ONLY, Me.TOG_SURFACEEL_SHADES_CONTOURS, Me.Separator145c, Me.TOG_SURFACEEL_POINTS, Me.BTN_GenSoilZoneWiz, Me.Separator145TT, Me.BTN_TopoGenGraphs, Me.BTN_TopoReportInstances, Me.Separator145AASD, Me.BTN_TOPO_AlertSets, Me.TOG_INCL_CONT_SETTLEMENT, Me.TOG_INCL_CONTOURS_INCLUDETOPO, Me.TOG_INCL_CONTOURS_INCLUDE_INCL, Me.Separator145t1, Me.BTN_ConnectTopoToDS})
         Me.PopupMenu83.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_TOPO_DS_VIEW_CLEAR, Me.TOG_TOPO_DS_VIEW_Dxyz, Me.TOG_TOPO_DS_VIEW_DxDS, Me.TOG_TOPO_DS_VIEW_Dxy, Me.TOG_TOPO_DS_VIEW_Dz, Me.TOG_TOPO_DS_VIEW_Dx, Me.TOG_TOPO_DS_VIEW_Dy, Me.Separator145, Me.TOG_TOPO_STORE_DS_GRAPHS, Me.Separator146, Me.BTN_SensorConnect2D_New, Me.Separator147, Me.TOG_DS_ForceKaFactorAASHTO})
         Me.PopupMenu84.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_Damage_Cost_Do_NotPerform, Me.Separator148, Me.TOG_Damage_Cost_Perform, Me.BTN_DamageCost_selectProfile, Me.Separator149, Me.BTN_DamageCostCalculateNow, Me.Separator150, Me.TOG_BDAMAGE_SHOW_COST_AVERAGE, Me.Separator151, Me.BTN_EXT_Damage_AllStructuresGlobal, Me.BTN_EXT_DamageIgnore})
         Me.PopupMenu85.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_DAMAGE_COST_CONTOUR_NONE, Me.TOG_DAMAGE_COST_CONTOUR_AVERAGE_UNIT, Me.TOG_DAMAGE_COST_CONTOUR_COST95, Me.TOG_DAMAGE_COST_CONTOUR_TOTAL, Me.TOG_DAMAGE_COST_CONTOUR_TOTAL_95, Me.Separator152BB, Me.BTN_Extruded_STR_AdjustEL, Me.BTN_TOPO_AdjustWallPer, Me.BTN_TopoGraphsDark, Me.TOG_BDG_MultiThread, Me.BTN_DGM_COST_CALC})
         Me.PopupMenu86.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_DRAW_2D_DESIGNSECTION, Me.TOG_TUNNEL_DS_QUICK_GEN, Me.Separator152_IMPGL, Me.BTN_ImportElevationsGoogle, Me.TOG_DrawSubwayAllignment, Me.BTN_ImportElevOpenStreet, Me.BTN_ImportTopo2, Me.TOG_ShowDTM_Triangulation, Me.TOG_DRAW_CROSS_SECTION, Me.Separator152CV, Me.TOG_DrawBoringOnMap, Me.TOG_POSITION_BORINGONMAP, Me.TOG_SHOW_3D_DXY, Me.TOG_DRAW_3D_EMBANKMENT, Me.Separator153, Me.Separator152, Me.TOG_GEN_DS_FROM_3D_EMBANKMENT, Me.TOG_DAMAGE_COST_CONTOUR_CATEGORY, Me.TOG_ADD_SUBWAY_STATION})
-        Me.RibbonTab3D.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroupMAP, Me.RibbonGroupSUR, Me.RibbonGroup113DSUP, Me.RibbonGroup11, Me.RibbonGroup3DGEN, Me.RibbonGroup32, Me.RibbonGroupPanel_EQ5, Me.Ribbon_Dynamic_PostProcess, Me.RibbonGroup33MSE, Me.RibbonGroup33STC, Me.RGB_TunnelsFS, Me.RGROUP_DRAW_AUTO2})
-        Me.RibbonGroupMAP.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLT_BUILDINGS})
         Me.PopupMenu87.Items.AddRange(New System.Windows.Forms.Control() {Me.Separator154E, Me.TOG_DRAW_PROJECT_REGION2, Me.BTN_ImportBuildingsGoogleMap2, Me.BTN_ImportBuildingsAtCurrentLatLong2, Me.BTN_BLDG_IMPORT_FILE2, Me.BTN_RemoveEXTstruct2, Me.TOG_MOVE_PLAN2})
-        Me.RibbonGroupSUR.Controls.AddRange(New System.Windows.Forms.Control() {Me.Separator154, Me.Separator155})
-        Me.RibbonGroup113DSUP.Controls.AddRange(New System.Windows.Forms.Control() {Me.Panel22, Me.BTN_OPTIMIZE_3DFRAME2})
-        Me.RibbonGroup3DGEN.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLT_Images, Me.Panel23_3D, Me.LAB_SUP_LEV, Me.Panel12})
         Me.PopupMenu88.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_ImgPlan2})
-        Me.RibbonGroup32.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLT_MAP, Me.SplitButton2, Me.CBX_SupportLevels, Me.BTN_TUNNEL_SETTL_3D_OPTS, Me.BTN_TunnelCostOpts, Me.BTN_DELETE_ALL_CONNECTIONS, Me.Separator139CC, Me.TOG_SHOW_3DCOST, Me.SPLT_CALC_3D, Me.SPLT_Wizard2D, Me.DRP_FEM_q, Me.DRP_FEM_sprin, Me.DRP_FE_SHOW, Me.SPLT_UTIL_DAMAGE_CLASS, Me.SPLT_UTL_DAMAGE_COST, Me.SPLT_TRANSPORTATION, Me.SPLT_PointsOfInterest, Me.SPLT_TRANSPORT_RESULTS, Me.DRP_SETTLVIEW_OPT})
         Me.PopupMenu89.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_MAP2, Me.BTN_TunnelSettlementAllDS, Me.Separator139a, Me.TOG_DRAW_UTILITY_QUICK, Me.Separator139d, Me.TOG_SHOW_DXY_UTILITIES})
         Me.PopupMenu90.Items.AddRange(New System.Windows.Forms.Control() {Me.ToggleButton2, Me.TOG_UTL_CONTOURS_DZ, Me.BTN_tunnelWizard})
         Me.PopupMenu91.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_CALC_3DFRAME, Me.BTN_Calc3D_CostONLY, Me.BTN_ExamineSTRwithinDIST})
         Me.PopupMenu92.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_SOE_Wizard, Me.BTN_BasementWiz, Me.BTN_StationWizFull, Me.Separator139SLB, Me.BTN_3D_GEN_SLABS_AT_WALLPER, Me.BTN_3D_GenAllSlabs, Me.BTN_GenBasementWalls, Me.BTN_Gen_BasementWallsALL, Me.TOG_HIDE_EXTRUDED_STRUCTURES})
         Me.PopupMenu93.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_FEMQ_qx, Me.TOG_FEMQ_qy, Me.TOG_FEMQ_absq, Me.RBTN_Results_CPHI})
-        Me.PopupMenu94.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_FEMprin_s1, Me.TOG_FEMprin_s2, Me.TOG_FEMprin_s3, Me.RBTM_Water_UnconfinedFlow})
-        Me.PopupMenu95.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_DRAW_FE_ShowEle, Me.TOG_DRAW_FE_ShowNodes, Me.Separator139BCC, Me.TOG_RT_BC_IncludeMsoilRESX, Me.TOG_FEM_normu, Me.BTN_SuProfileList, Me.BTN_SuProfileAssign, Me.BTN_STRC_IS800_2007, Me.Separator139, Me.TOG_UTL_CONTOURS_axialStrain, Me.TOG_UTL_CONTOURS_ShearStrainV, Me.TOG_UTL_CONTOURS_ShearStrainH, Me.TOG_UTL_CONTOURS_ShearStrainCOMB, Me.BTN_DAMAGE_UTIL_ONLY, Me.TOG_UTL_CONTOURS_DAMAGESCORE})
+        Me.PopupMenu94.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_FEMprin_s1, Me.TOG_FEMprin_s2, Me.TOG_FEMprin_s3, Me.TOG_FEMprin_FAILRAT, Me.TOG_FEMprin_LoadAngle})
+        Me.PopupMenu95.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_DRAW_FE_ShowEle, Me.TOG_DRAW_FE_ShowNodes, Me.Separator139BCC, Me.TOG_RT_BC_IncludeMsoilRESX, Me.TOG_FEM_normu, Me.BTN_SuProfileList, Me.BTN_SuProfileAssign, Me.Separator139, Me.TOG_UTL_CONTOURS_axialStrain, Me.TOG_UTL_CONTOURS_ShearStrainV, Me.TOG_UTL_CONTOURS_ShearStrainH, Me.TOG_UTL_CONTOURS_ShearStrainCOMB, Me.BTN_DAMAGE_UTIL_ONLY, Me.TOG_UTL_CONTOURS_DAMAGESCORE})
         Me.PopupMenu96.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_UTL_PROF_EDIT, Me.BTN_UTL_PROF_RESET, Me.BTN_UTL_PROF_ADD_NEW, Me.BTN_UTL_DMG_DEL})
         Me.PopupMenu97.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_TransportCalc, Me.BTN_TrimSurfaceBeyondProject, Me.TOG_ADD_3DRAKER, Me.Separator156cc, Me.BTN_TrasportServiceLevels})
         Me.PopupMenu98.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_PointOfInterestAdd, Me.BTN_PointOfInterestGENAUTO, Me.BTN_PointsOfInterestDelete, Me.BTN_RoutingOptions, Me.SeparatorTRV})
         Me.PopupMenu99.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_TRANSPORT_None, Me.TOG_TRANSPORT_SERVICELEVEL, Me.Separator156, Me.TOG_TRANSPORT_VIEWROUTES, Me.TOG_ARCH_ALL_DS, Me.BTN_FEM_DRAWSCALE, Me.Separator157, Me.BTN_WALESEG_RECONNECT})
         Me.PopupMenu100.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_SETTL_3D_NO_PT, Me.TOG_SETTL_3D_SHOW_DV, Me.TOG_MoveMapRef, Me.BTN_TRASPO_BASIC_CALC, Me.Separator158, Me.BTN_edit_Time_Histories})
-        Me.RibbonGroupPanel_EQ5.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_FEM_Seismic_Mode})
         Me.PopupMenu101.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_FEM_SEISMIC_PSEUDOSTATIC, Me.BTN_FEM_SEISMIC_TIMEHISTORY})
-        Me.Ribbon_Dynamic_PostProcess.Controls.AddRange(New System.Windows.Forms.Control() {Me.CBX_dynamicTimestepView, Me.BTN_dynamicShowAnalysis, Me.BTN_FEM_THoptions, Me.Separator159E, Me.BTN_ImportUtilitiesShapeFile, Me.BTN_ImportSubwayLinesShapeFiles, Me.TOG_IgnoreHoopAction, Me.Separator159, Me.BTN_ImportSoils, Me.BTN_ExportSoilsBorings, Me.BTN_ImportBuildingsFromDxf, Me.Separator160, Me.TOG_TreatWallAsLagging, Me.TogDrawSoilReinfOnWall, Me.BTN_DriveMSE})
-        Me.RibbonGroup33MSE.Controls.AddRange(New System.Windows.Forms.Control() {Me.TXT_MSE_FS_GEO, Me.TXT_MSE_PHI_STR, Me.Separator161GR, Me.GRP_GRAV_ROT_FS, Me.DRP_MSE_Sliding, Me.DRP_MSE_BEARING, Me.DRP_CODES_CAN, Me.TXT_ViewHeight})
         Me.PopupMenu102.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_GRV_SUP_0, Me.TOG_GRV_SUP_1, Me.TOG_GRV_SUP_2})
         Me.PopupMenu103.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_MSE_SLIDE_0, Me.TOG_MSE_SLIDE_1, Me.Separator161MSE})
-        Me.PopupMenu104.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_MSE_BEARING_0, Me.TOG_MSE_BEARING_1, Me.TOG_GRAVITY_AVERAGE_BEARING_STRESS, Me.BTN_EXTR_STR_REGEN_WALLS, Me.TOG_Draw_PointsOfInterest, Me.RBTM_RES_D_Coulomb_DAS, Me.RBTM_RES_D_Coulomb_DAS2, Me.Separator161CC, Me.BTN_ConsequenceLevel})
+        Me.PopupMenu104.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_MSE_BEARING_0, Me.TOG_MSE_BEARING_1, Me.TOG_GRAVITY_AVERAGE_BEARING_STRESS, Me.BTN_EXTR_STR_REGEN_WALLS, Me.TOG_Draw_PointsOfInterest, Me.Separator161CC, Me.BTN_ConsequenceLevel})
         Me.PopupMenu105.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_LC_CAN_NR24, Me.BTN_LC_CAN_NR24_28_CRANES, Me.Separator161, Me.BTN_LC_CAN_S16_9_LOW, Me.BTN_LC_CAN_S16_9_TYP, Me.BTN_LC_CAN_S16_9_HIGH, Me.Separator162})
-        Me.RibbonGroup33STC.Controls.AddRange(New System.Windows.Forms.Control() {Me.DRP_DRAW_STONE_COL, Me.SPLT_BIM})
         Me.PopupMenu106.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_DRAW_STONE_COLUMN, Me.TOG_DRAW_STONE_COLUMN_GROUP, Me.BTN_STONEC_DEL_ALL, Me.BTN_WIZ_EMBANKMENT, Me.BTN_RailwaySpeedProf, Me.BTN_FEM_CALC_RESUME_FROM_LAST, Me.BTN_EQUATIONS_INCLUDE, Me.Separator163CD, Me.BTN_LaunchCadmapper, Me.TOG_GRAV_HIGH_FS_ROT, Me.BTN_3D_WIZ_CATERPILLAR_SOE, Me.BTN_3D_FEM_VIEW_MODEL, Me.TOG_DRAW_WALL_TO_INSERT, Me.BTN_timeDomainResults, Me.Separator163D, Me.BTN_SubwayOperationalSettings, Me.BTN_SubwayOperationalAnalyze, Me.Separator163OPP, Me.BTN_SubwayOperationalResults, Me.Separator163, Me.Separator164, Me.TOG_SOURCE_POINTS_SHOW, Me.BTN_SubwayOper_ShowNewResults, Me.BTN_SourcePointsRegen, Me.BTN_DeleteLeftWall})
-        Me.PopupMenu107.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_ExportBIMfile, Me.BTN_TrainTravelAnalysisResults, Me.Separator165CC, Me.BTN_SEGMENTAL_RING_TEMPLATES, Me.BTN_SEG_LINING_PANELS, Me.TOG_FEM_RESET_DISPLACEMENTS, Me.TOG_UseSteelForSecantShear, Me.BTN_TBM_Profiles, Me.BTN_TunnelGaskets})
-        Me.RGB_TunnelsFS.Controls.AddRange(New System.Windows.Forms.Control() {Me.TXT_TBM_ConcretePHI, Me.TXT_FS_Panel_hanging, Me.TXT_FS_GasketTunnel, Me.SPLT_SUBWAY_OPTIMIZER, Me.DRP_Tunnel2D, Me.SPLT_TUNNEL_ANALYSIS_OPTS})
+        Me.PopupMenu107.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_ExportBIMfile, Me.BTN_TrainTravelAnalysisResults, Me.Separator165CC, Me.BTN_SEGMENTAL_RING_TEMPLATES, Me.BTN_SEG_LINING_PANELS, Me.TOG_FEM_RESET_DISPLACEMENTS, Me.TOG_UseSteelForSecantShear, Me.BTN_TBM_Profiles, Me.BTN_TunnelGaskets, Me.TOG_BIM_ExportGroundSurfaceAsSLAB})
         Me.PopupMenu108.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_SUBWAY_OPT_PERFORM, Me.Separator1651, Me.BTN_SUBWAYOPT_GEN_STATIONS_FROM_ROADS, Me.TOG_FIT_START_STATION, Me.TOG_FIT_STATION_AT_POINT2, Me.TOG_FIT_END_STATION, Me.Separator1652, Me.TOG_SUBWAY_OPT_DRAW_REGION, Me.TOG_SUBWAY_SEARCH_NO_PASS_REGIONS, Me.Separator1653, Me.TOG_SUBWAYOPT_SHOW_STATIONS, Me.TOG_OPTIMIZE_TUNNEL_LINING})
         Me.PopupMenu109.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_FEM_HideTunnelResults, Me.TOG_SHOW_TUNNEL_JOINT_STRESSES, Me.TOG_TUNNEL_JOINT_ROTATIONS, Me.BTN_TunnelDataOpts})
-        Me.PopupMenu110.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_TUNNEL_SPRINGS_DO_NOT_RUN, Me.TOG_MOVE_ROADS, Me.TOG_HideRoads, Me.BTN_ImportSubwayDXF, Me.BTN_SCODES_BS_97_ACCIDENTAL, Me.BTN_SCODES_GEN_BS_EC7, Me.BTN_SCODES_GEN_BS_EC7_DA1_AND_ACCIDENTAL, Me.TOG_DRAW_FE_MESHZONE, Me.TOG_TUNNEL_SHOW_VOLUMELOSS, Me.TOG_TUNNEL_SHOW_INFLOWS, Me.BTN_SCODES_GEN_AASHTO9TH_EXTEND, Me.BTN_SCODES_PAS8610_2016, Me.BTN_SCODES_AREAMA_2019, Me.Separator165, Me.BTN_SoilStatisticalProp, Me.Separator166, Me.TOG_ANALYSIS_STATISTICAL, Me.Separator167CC, Me.BTN_STAT_SETTINGS, Me.BTN_SCODES_ASCE7_22_LRFD, Me.Separator167, Me.Separator168FW, Me.BTN_FloodAnalysisSettings, Me.TOG_WAVE_ISFLOODING, Me.TOG_FLOW_ISFLOODING})
-        Me.RibbonTabPageFEM3D.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroupFEM3D_OPTS, Me.RibbonGroup33_FEM_VIEW, Me.RibbonGroup3D_FEMRES, Me.RibbonGroup33FEM3DSL, Me.RibbonGroup33, Me.RibbonGroup34UNDO, Me.RibbonGroup2, Me.RibbonGroupDiagrams, Me.RibbonGroup3, Me.RibbonGroup_PileSettings, Me.Group_UserGraphs, Me.RibbonGroup27, Me.RibbonGroup31, Me.RibbonGroup34W, Me.RibbonGroup4})
-        Me.RibbonGroup33_FEM_VIEW.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_VIEW_3D_FEM})
-        Me.RibbonGroup3D_FEMRES.Controls.AddRange(New System.Windows.Forms.Control() {Me.Tool_Erase3, Me.BTN_TrainSections, Me.SPLT_FEM3D_MODEL_OPT, Me.SPLT_FEM3D_STAGE_OPTS, Me.SPLT_RES_FEM3D_SOIL, Me.SPLT_RES_FEM3D_SUPPORTS, Me.SplitButton3, Me.SPLT_RES_FEM3D_WALLS, Me.SPLT_FEM3D_HIDE})
+        Me.PopupMenu110.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_TUNNEL_SPRINGS_DO_NOT_RUN, Me.TOG_MOVE_ROADS, Me.TOG_HideRoads, Me.BTN_ImportSubwayDXF, Me.TOG_DRAW_FE_MESHZONE, Me.TOG_TUNNEL_SHOW_VOLUMELOSS, Me.TOG_TUNNEL_SHOW_INFLOWS, Me.Separator165, Me.BTN_SoilStatisticalProp, Me.Separator166, Me.TOG_ANALYSIS_STATISTICAL, Me.Separator167CC, Me.BTN_STAT_SETTINGS, Me.Separator167, Me.Separator168FW, Me.BTN_FloodAnalysisSettings, Me.TOG_WAVE_ISFLOODING, Me.TOG_FLOW_ISFLOODING})
         Me.PopupMenu111.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_FEM3D_MODEL_OPT})
         Me.PopupMenu112.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_FEM3D_StageOpts})
-        Me.PopupMenu113.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_RESFEM_SOIL_NONE, Me.Separator168, Me.TOG_RESFEM_SOIL_Sxx, Me.TOG_RESFEM_SOIL_SYY, Me.TOG_RESFEM_SOIL_SZZ, Me.Separator169, Me.TOG_RESFEM_SOIL_txx, Me.TOG_RESFEM_SOIL_TYY, Me.TOG_RESFEM_SOIL_TYZ, Me.Separator170, Me.TOG_RESFEM_SOIL_DX, Me.TOG_RESFEM_SOIL_DYY, Me.TOG_RESFEM_SOIL_DZZ})
+        Me.PopupMenu113.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_RESFEM_SOIL_NONE, Me.Separator168, Me.TOG_RESFEM_SOIL_Sxx, Me.TOG_RESFEM_SOIL_SYY, Me.TOG_RESFEM_SOIL_SZZ, Me.Separator169, Me.TOG_RESFEM_SOIL_txx, Me.TOG_RESFEM_SOIL_TYY, Me.TOG_RESFEM_SOIL_TYZ, Me.Separator170, Me.TOG_RESFEM_SOIL_DX, Me.TOG_RESFEM_SOIL_DYY, Me.TOG_RESFEM_SOIL_DZZ, Me.TOG_RESFEM_SOIL_DTOTAL, Me.TOG_RESFEM3D_SOIL_FAILRAT, Me.TOG_RESFEM3D_SOIL_LOADANGLE})
         Me.PopupMenu114.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_RESFEM3_SUP_NONE, Me.Separator171, Me.TOG_RESFEM3_SUP_AXIAL, Me.Separator173, Me.TOG_RESFEM3_SUP_Qy, Me.TOG_RESFEM3_SUP_SHEAR_Qz, Me.Separator172, Me.TOG_RESFEM3_SUP_TORSION, Me.Separator174, Me.TOG_RESFEM3_SUP_Mxx, Me.TOG_RESFEM3_SUP_Myy, Me.Separator175, Me.TOG_RESFEM3_SUP_Uxx, Me.TOG_RESFEM3_SUP_DYY, Me.TOG_RESFEM3_SUP_DZZ, Me.Separator176})
         Me.PopupMenu115.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_FEM3D_HIDE_SOIL, Me.TOG_FEM3D_HIDE_WALLS, Me.TOG_FEM3D_HideBuildings})
-        Me.RibbonGroup33FEM3DSL.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLT_3D_SURFACES, Me.SPLT_3D_SOIL})
         Me.PopupMenu116.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_EDIT_GROUNDSURFACE, Me.BTN_SURFACE_EXC_EDIT, Me.BTN_FEM3D_WATER})
         Me.PopupMenu117.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_FEM3D_SOIL_STRATA_EDIT, Me.Separator181, Me.TOG_RESFEM3_SUP_rx, Me.TOG_RESFEM3_SUP_ry, Me.TOG_RESFEM3_SUP_rz})
-        Me.PopupMenu118.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_RESFEM3_SHELL_NONE, Me.Separator177, Me.TOG_RESFEM3_SHELL_s11, Me.TOG_RESFEM3_SHELL_s22, Me.TOG_RESFEM3_SHELL_s12, Me.Separator178, Me.TOG_RESFEM3_SHELL_m11, Me.TOG_RESFEM3_SHELL_m22, Me.TOG_RESFEM3_SHELL_m12, Me.Separator179, Me.TOG_RESFEM3_SHELL_q1, Me.TOG_RESFEM3_SHELL_q2, Me.Separator180, Me.TOG_RESFEM3_SHELL_ux, Me.TOG_RESFEM3_SHELL_uy, Me.TOG_RESFEM3_SHELL_uz, Me.Separator182, Me.TOG_RESFEM3_SHELL_rx, Me.TOG_RESFEM3_SHELL_ry, Me.TOG_RESFEM3_SHELL_rz, Me.TOG_FEM3D_HIDE_walers, Me.TOG_FEM3D_HIDE_struts})
-        Me.RibbonGroup33.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_FEM3D_GEN_MESH, Me.SPLT_FEM3D_CALC, Me.DRP_FEM3D_Undrained, Me.SPLT_FEM3D_WAT})
+        Me.PopupMenu118.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_RESFEM3_SHELL_NONE, Me.Separator177, Me.TOG_RESFEM3_SHELL_s11, Me.TOG_RESFEM3_SHELL_s22, Me.TOG_RESFEM3_SHELL_s12, Me.Separator178, Me.TOG_RESFEM3_SHELL_m11, Me.TOG_RESFEM3_SHELL_m22, Me.TOG_RESFEM3_SHELL_m12, Me.Separator179, Me.TOG_RESFEM3_SHELL_q1, Me.TOG_RESFEM3_SHELL_q2, Me.Separator180, Me.TOG_RESFEM3_SHELL_ux, Me.TOG_RESFEM3_SHELL_uy, Me.TOG_RESFEM3_SHELL_uz, Me.Separator182, Me.TOG_RESFEM3_SHELL_rx, Me.TOG_RESFEM3_SHELL_ry, Me.TOG_RESFEM3_SHELL_rz, Me.TOG_FEM3D_HIDE_walers, Me.TOG_FEM3D_HIDE_struts, Me.TOG_RESFEM3_SHELL_COMB_S, Me.TOG_RESFEM3_SHELL_uxy})
         Me.PopupMenu119.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_FEM3D_CALC, Me.BTN_FEM3D_CALC_FROM_LAST, Me.TOG_FEM3D_SHOW_DEFORMED, Me.BTN_LAGGING_ARCHING})
         Me.PopupMenu120.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_FEM3U_DesignSection, Me.TOG_FEM3U_Drained, Me.TOG_FEM3U_UNDRAINED, Me.TOG_FEM3U_DEFAULT})
-        Me.PopupMenu121.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_FEM3D_HYD, Me.TOG_FEM3D_FLOW, Me.TOG_FEM3D_HideWaterSurfaces, Me.TOG_FEM3D_HIDE_ANCHORS3D, Me.TOG_FEM3D_HIDE_SLABS3D, Me.BTN_SCODES_AASHTO9TH_SEPARATEWIND, Me.TOG_TUNNELRES_SMOOTH, Me.BTN_FEM3D_ADD_STAGE, Me.BTN_FEM3D_DELETESTAGE, Me.BTN_FEM3D_InsertStage, Me.TOG_LimitCantileverShear, Me.BTN_LimitCantileverShear})
-        Me.RibbonGroup34UNDO.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_UNDO_DISABLE, Me.BTN_FEM3D_SUMMARY, Me.BTN_FEM_STAGEALL, Me.BTN_3D_WIZ_CATERPILLAR_SOE2, Me.TOG_SELECT_SLAB3D_TIEDOWNS, Me.BTN_ADD_TIEDOWNS_SLAB3D, Me.BTN_ADD_PILES_GROUP_SLAB3D, Me.TOG_FEMadjustWalers, Me.BTN_REFRESH_FEM3D, Me.DRP_3D_SURCHARGE, Me.DRP_Anchor3D_QUICK, Me.DRP_HK_CODES, Me.DRP_RES_WATER3D, Me.SPLT_GIF_GENERATOR, Me.DRP_FEM3D_GIF, Me.DRP_FEM3D_soilcutsection, Me.TOG_HDD_STR_INSTALL, Me.TOG_HDD_STR_OPER, Me.TOG_HDD_RES_AxialOper, Me.Separator188_A, Me.TOG_HDD_RES_Pallow, Me.Separator188, Me.DRP_DRAW_3D_ELEMENTS, Me.DRP_SCODES_CALTRANS, Me.DRP_CAP_PLAN_REACT, Me.ButtonGroupBEFStability, Me.SeparatorAnalysis, Me.ButtonGroupMeshDeltaValue, Me.DropDown1})
+        Me.PopupMenu121.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_FEM3D_HYD, Me.TOG_FEM3D_FLOW, Me.TOG_FEM3D_HideWaterSurfaces, Me.TOG_FEM3D_HIDE_ANCHORS3D, Me.TOG_FEM3D_HIDE_SLABS3D, Me.TOG_TUNNELRES_SMOOTH, Me.BTN_FEM3D_ADD_STAGE, Me.BTN_FEM3D_DELETESTAGE, Me.BTN_FEM3D_InsertStage, Me.TOG_LimitCantileverShear, Me.BTN_LimitCantileverShear})
         Me.PopupMenu122.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_3D_ADD_WALL_PERIMETER_SURCHARGES, Me.TOG_FEM3D_HIDE_LOADS, Me.TOG_FEM3D_HIDE_FOUNDATIONS, Me.TOG_FEM3D_HIDE_TUNNELS, Me.TOG_FEM3D_HIDE_BOLTS, Me.TOG_FEM3D_VIEWMAXSCALES, Me.TOG_DRAW_STRUT_SPLAY, Me.BTN_REMOVE_DUPLICATE_STR, Me.BTN_REGEN_WALLPERIMETER_ELEV, Me.BTN_Anchors3DIntersect, Me.Separator183cc, Me.BTN_Anchor3DIntersectionRep, Me.TOG_ANCHOR3D_SHOW_INTERSECTED, Me.TOG_ShowIntersectionCones})
         Me.PopupMenu123.Items.AddRange(New System.Windows.Forms.Control() {Me.Separator183AAA, Me.BTN_ANCH3D_SetAngles, Me.BTN_ANCH3D_SetAngles_CurrentLevel, Me.Separator183AABB, Me.BTN_ANCH3D_TO_ROCK_ALL, Me.Separator183f, Me.BTN_DeleteAnchorsAboveWalls, Me.BTN_MoveTopAnchorRows, Me.Separator183NC, Me.BTN_3D_NODES_MERGE_DELETE})
         Me.PopupMenu124.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_HK_2020_GFM, Me.BTN_HK_2020_PFM, Me.Separator183PB, Me.TOG_PILE_ABUT_MODE})
@@ -2374,46 +2423,29 @@ Partial Class DeepMainElegant
         Me.PopupMenu127.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_FEM3D_ExportGIF, Me.BTN_FEM3D_GIF_LAST_CLEAR})
         Me.PopupMenu128.Items.AddRange(New System.Windows.Forms.Control() {Me.Separator183, Me.BTN_GEN_FEM3D_2D_SECTION, Me.TOG_FEM3D_Hide2Dsections, Me.Separator184, Me.BTN_FEM3D_LineViewItems, Me.TOG_FEM3D_LinesVisible, Me.Separator186, Me.TOG_FEM3D_DIS_EXTRUDE})
         Me.PopupMenu134.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_DRAW_3D_PINPILE, Me.Separator189BB, Me.BTN_DELETE_ALL_BRACKETS, Me.BTN_BRACKETS_GEN_THIS_LEVEL, Me.BTN_BRACKETS_REGEN_ALL, Me.Separator1893, Me.BTN_SHOW_3D_SUMMARY, Me.Separator189CC, Me.BTN_COLUMNS_QUICK_GEN, Me.Separator189, Me.TOG_GEN_DECK_BEAMS})
-        Me.PopupMenu135.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_SCODES_GEN_CALTRANS_12b, Me.BTN_SCODES_GEN_CALTRANS_12_MOD_B, Me.BTN_CALTRANS_2019_8TH, Me.BTN_CALTRANS_2019_8TH_ABUTMENTS, Me.Separator190, Me.TOG_UseAxialFSgeotechForOpt, Me.TOG_FS_HYD_WalLEmbed, Me.BTN_FS_ROT_ADVANCED, Me.BTN_INCL_PASS_FITTED_FROM_OTHER_DS})
+        Me.PopupMenu135.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_SCODES_GEN_CALTRANS_12b, Me.BTN_SCODES_GEN_CALTRANS_12_MOD_B, Me.BTN_CALTRANS_2019_8TH, Me.BTN_CALTRANS_2019_8TH_ABUTMENTS, Me.Separator190, Me.TOG_UseAxialFSgeotechForOpt, Me.TOG_FS_HYD_WalLEmbed, Me.BTN_FS_ROT_ADVANCED, Me.BTN_INCL_PASS_FITTED_FROM_OTHER_DS, Me.BTN_SCODES_GEN_CALTRANS_12, Me.BTN_SCODES_GEN_CALTRANS_12_MOD, Me.BTN_CALTRANS_SETTINGS})
         Me.PopupMenu137.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_CAP_PILE_R_NotVisib, Me.TOG_CAP_PILE_R_Total, Me.TOG_CAP_PILE_R_XY, Me.TOG_CAP_PILE_R_X, Me.TOG_CAP_PILE_R_Y, Me.TOG_CAP_PILE_R_LocalXY, Me.TOG_ShowPileXDirection, Me.TOG_CAP_PILE_R_Z, Me.BTN_EditStrutPressLevels3D, Me.BTN_WIZ_BREAKWATER, Me.BTN_ImportBoringsAI})
-        Me.ApplicationMenuRightPanePopupMenu1.Items.AddRange(New System.Windows.Forms.Control() {Me.ButtonSaveAs_, Me.SaveAsVersion2007_, Me.SaveAsVersion2006_})
-        Me.RibbonGroup2.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_ShowTransparent, Me.RBTN_SCODES_EDIT, Me.Panel3, Me.Panel5, Me.RBTN_Results_GlobalEnv, Me.RBTN_Results_STR, Me.RBTN_Results_WaterNet, Me.RBTN_Results_Wlineload})
-        Me.RibbonGroupDiagrams.Controls.AddRange(New System.Windows.Forms.Control() {Me.MNU_DIS_M_Gradient, Me.Separator13, Me.Separator14, Me.RBTM_CONC_ITA2000_ULT, Me.RBTM_CONC_ITA2000_ALL})
+        Me.ApplicationMenuRightPanePopupMenu1.Items.AddRange(New System.Windows.Forms.Control() {Me.ButtonSaveAs_, Me.SaveAsVersion2007_, Me.SaveAsVersion2006_, Me.BTN_SaveAsVersion2012, Me.BTN_SaveAsVersion2011_1})
         Me.Panel21.Controls.AddRange(New System.Windows.Forms.Control() {Me.Panel9})
-        Me.RibbonGroup3.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_RAT_COMB, Me.TOG_RAT_Moment, Me.TOG_RAT_Shear, Me.SPLT_Settlements})
         Me.PopupMenu30.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_REP_Options, Me.BTN_REP_PrintSummary})
-        Me.PopupMenu55.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_PerformBatchTestingWithSave, Me.BTN_BatchForm, Me.TOG_Zoom1to1, Me.TOG_SLP_ANAL_BISHOP, Me.Separator67, Me.Separator68, Me.BTN_STRC_EUR_ALLOW, Me.BTN_SCODES_GEN_EUR_DA1, Me.Separator69, Me.Separator70})
-        Me.RibbonGroup_PileSettings.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_PileSettings, Me.Separator72, Me.LAB_SoilNailTestQskin, Me.ButtonGroupSlopeNailsQ, Me.Panel10})
-        Me.Group_UserGraphs.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_UserGraphs, Me.RBTM_STR_Standard_3, Me.Separator73, Me.TOG_SLP_RadiiWallBottom})
-        Me.RibbonGroup27.Controls.AddRange(New System.Windows.Forms.Control() {Me.DRP_Supports})
-        Me.PopupMenu56.Items.AddRange(New System.Windows.Forms.Control() {Me.Separator43})
-        Me.RibbonGroup31.Controls.AddRange(New System.Windows.Forms.Control() {Me.DRP_Loads, Me.DRP_SCODES_USACE, Me.SPLT_AI_CHAT, Me.SPLT_CN_LoadCombs, Me.SPLT_CALIBRATION_AI})
+        Me.PopupMenu55.Items.AddRange(New System.Windows.Forms.Control() {Me.Separator67, Me.Separator68, Me.Separator69, Me.Separator70})
         Me.PopupMenu57.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_PILERES_LOCAL_REACT, Me.Separator191, Me.Separator192})
         Me.PopupMenu138.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_SCODE_USACE_EM1110_2_2104_TableE1, Me.BTN_SCODE_USACE_EM1110_2_2104_TableE2, Me.BTN_SCODE_USACE_EM1110_2_2104_TableE3})
         Me.PopupMenu139.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_AI_CHAT_DO_NOT_START, Me.BTN_START_WIZ, Me.BTN_AI_GenerateProblemCases, Me.Separator193})
         Me.PopupMenu140.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_SCODES_GEN_CN3_2, Me.BTN_SCODES_GEN_CN2_2, Me.BTN_SCODES_GEN_CN1_2, Me.BTN_SCODES_SWEDEN_EC7_1997})
         Me.PopupMenu141.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_CalibrationAnalysis, Me.btn_getstartedWiz2, Me.BTN_ExampleVideos, Me.BTN_TrainingVideos})
-        Me.RibbonGroup34W.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_Workshops, Me.Separator194_UNSAT, Me.BTN_UnsatOptions, Me.Separator194T, Me.BTN_TransientParameters, Me.BTN_FEM_3D_Prestress, Me.BTN_REP_Print_Current, Me.BTN_REP_Print_AllDS, Me.BTN_REP_Print_DSreportALL, Me.BTN_REP_Print_DSreport, Me.BTN_REP_Print_QuickSummary, Me.BTN_REP_FullOptions, Me.Separator15, Me.RBTM_EQ_WoodManual, Me.Separator16, Me.RBTM_EQ_Mononobe, Me.Separator17, Me.Separator18, Me.Separator19, Me.RBTM_EQ_Rigid})
-        Me.RibbonGroup4.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLT_LoadComb, Me.PANEL_LoadComb, Me.CHK_UseLC, Me.CBX_LoadCombs, Me.Label3})
         Me.PopupMenu31.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_ShowLoadCombinations, Me.Separator23, Me.BTN_GenerateLCpermutations, Me.Separator24, Me.BTN_GenerateAllDS})
-        Me.PopupMenu32.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_STRC_US_ALLOW, Me.BTN_STRC_US_LRFD, Me.BTN_STRC_EUR, Me.Separator25, Me.Separator26, Me.BTN_CodeAdvanced})
-        Me.RibbonTabPage14.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup5})
-        Me.RibbonGroup5.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_Use_Custom_FS_TBGEO, Me.TXT_Tieback_FS_Geo, Me.TOG_ShowMcap, Me.TOG_ShowVcap, Me.Separator27, Me.TOG_ConsiderServiceConc, Me.RBTN_Results_Axial, Me.RBTN_Results_iHYD, Me.BTN_STRC_ITA, Me.Separator28, Me.TOG_CodesShowIndividual, Me.TOG_RESFEM_SOIL_DTOTAL, Me.Separator185, Me.TOG_RESFEM3D_SOIL_FAILRAT, Me.TOG_RESFEM3D_SOIL_LOADANGLE, Me.TOG_RESFEM3_SHELL_COMB_S, Me.TOG_RESFEM3_SHELL_uxy, Me.TOG_FEMprin_FAILRAT, Me.TOG_FEMprin_LoadAngle, Me.Separator187, Me.SPLT_EC7_2023, Me.DRP_HYDFRAC_RES, Me.SPLT_HDD_2D})
+        Me.PopupMenu32.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_STRC_US_ALLOW, Me.BTN_STRC_US_LRFD, Me.BTN_STRC_EUR, Me.Separator25, Me.Separator26, Me.BTN_CodeAdvanced, Me.BTN_STRC_ITA, Me.BTN_STRC_US_AASHTO, Me.BTN_STRC_EUR_ALLOW, Me.BTN_STRC_IS800_2007, Me.BTN_CODEMODE_ASD1989})
         Me.PopupMenu129.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_SCODES_EC7_23_CC1, Me.BTN_SCODES_EC7_23_CC2, Me.BTN_SCODES_EC7_23_CC3, Me.BTN_HEELBLOCKS, Me.TOG_FEM3D_HIDE_SOILZONES, Me.TOG_DRAW_Utility2D})
         Me.PopupMenu130.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_HDD_RES_Pmax, Me.TOG_HDD_RES_Ufluid, Me.BTN_HDD_Calc3D, Me.Separator1888, Me.BTN_HDD_CALCULATE_3D})
         Me.PopupMenu131.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_HDD_OPTS_2D, Me.BTN_HDD_CALC_2D, Me.TOG_HDD_RES_PullThrust, Me.BTN_UtilitySections, Me.TOG_RES_HDD_StressCheck, Me.TOG_RES_HDD_Settlement, Me.TOG_RES_HDD_Pmin})
-        Me.BTN_SOE_AI_OPTS.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup34_AI_OPTS})
-        Me.RibbonGroup34_AI_OPTS.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLIT_AI_EXC, Me.DRP_HDD_STRESS_CHECKS, Me.Transparent_HScrollBar1, Me.btnAddTieback3, Me.btnAddRaker2, Me.btnAddSlab2, Me.btnAddFixed2, Me.btnAddSpring2, Me.btnAddWalerSupport2, Me.btnAddHeelblock2, Me.btnAddStrut3, Me.btnAddStripSurcharge2, Me.btnAddSurfaceLineLoad, Me.RBTN_ShowDiagrams, Me.TOG_Clough, Me.TOG_CloughUseMod, Me.RBTM_Water_Transient, Me.RTXT_EQ_Ax, Me.RTXT_EQ_Az, Me.TOG_Settle_Calc, Me.RibbonDrop_Drive, Me.RibbonDrop_Resist, Me.RibbonDrop_AnalysisType, Me.LABEL_SOILCODE, Me.RBTN_DriveFluidPressures, Me.TXT_Tieback_FS_STR, Me.btnDrawWalerBeam2, Me.CHK_SoilNailTestQskin, Me.CHK_CalculateGEOaxial, Me.TOG_ShowGlobalAxes, Me.TOG_RES_AI_SHOW_DX_PREDICT, Me.TOG_IGNORE_SUP_ELEMENTS, Me.TOG_DrawBasementWall, Me.TOG_SupportElements, Me.TOG_GEN_AI_AllDesignSections, Me.TOG_GEN_AI_CalculateDS, Me.TOG_UsePlasticModulusSheetPiles, Me.TOG_NoWalls, Me.TOG_BIM_ExportGroundSurfaceAsSLAB, Me.SPLT_Reports})
         Me.PopupMenu132.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_AI_SOE_CALC, Me.BTN_AI_SOE_OPTS})
         Me.PopupMenu133.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_HDD_STR_NONE, Me.TOG_HDD_STR_MAX})
         Me.Panel9.Controls.AddRange(New System.Windows.Forms.Control() {Me.LST_Sections})
-        Me._PanelMain.BringToFront()
-        Me.Ribbon1.ApplicationMenu = Me.ApplicationMenu1
         Me.RDROP_DisplayResults.Popup = Me.PopupMenu25
         Me.BTN_recentFiles.Popup = Me.RecentFilesPopup
         Me.BTN_CustomLayers.Popup = Me.PopupMenu37
         Me.DRP_SlopeOther.Popup = Me.PopupMenu38
-        Me.BTN_SLP_RAD_OPT.Popup = Me.PopupMenu33
         Me.BTN_CPT.Popup = Me.PopupMenu40
         Me.DropSave.Popup = Me.PopupMenu41
         Me.DropOpen.Popup = Me.PopupMenu42
@@ -2433,7 +2465,7 @@ Partial Class DeepMainElegant
         Me.RibbonDrop_SCODE.Popup = Me.PopupMenu5
         Me.DRP_STAGES_DEL.Popup = Me.PopupMenu60
         Me.DropDown2.Popup = Me.PopupMenu61
-        Me.SPL_CodeOptions.Popup = Me.PopupMenu62
+        Me.SPL_CodeOptions.Popup = Me.PopupMenu32
         Me.DRP_BEAM_LEM.Popup = Me.PopupMenu63
         Me.SPLT_TEST_ActiveWedges.Popup = Me.PopupMenu64
         Me.DRP_EQ_Mode_TwoWalls.Popup = Me.PopupMenu65
@@ -2470,6 +2502,12 @@ Partial Class DeepMainElegant
         Me.SPLT_UTIL_DAMAGE_CLASS.Popup = Me.PopupMenu96
         Me.SPLT_TRANSPORTATION.Popup = Me.PopupMenu97
         Me.SPLT_PointsOfInterest.Popup = Me.PopupMenu98
+        Me.LST_Sections.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.ColumnHeader1, Me.ColumnHeader2, Me.ColumnHeader3, Me.ColumnHeader4})
+        Me._PanelMain.BringToFront()
+        Me.Ribbon1.ApplicationMenu = Me.ApplicationMenu1
+    End Sub
+
+    Private Sub InitializeComponentPart8()
         Me.SPLT_TRANSPORT_RESULTS.Popup = Me.PopupMenu99
         Me.DRP_SETTLVIEW_OPT.Popup = Me.PopupMenu100
         Me.BTN_FEM_Seismic_Mode.Popup = Me.PopupMenu101
@@ -2484,7 +2522,6 @@ Partial Class DeepMainElegant
         Me.SPLT_TUNNEL_ANALYSIS_OPTS.Popup = Me.PopupMenu110
         Me.SPLT_FEM3D_MODEL_OPT.Popup = Me.PopupMenu111
         Me.SPLT_FEM3D_STAGE_OPTS.Popup = Me.PopupMenu112
-        Me.SPLT_RES_FEM3D_WALLS.Popup = Me.PopupMenu113
         Me.SPLT_FEM3D_HIDE.Popup = Me.PopupMenu115
         Me.SPLT_3D_SURFACES.Popup = Me.PopupMenu116
         Me.SPLT_3D_SOIL.Popup = Me.PopupMenu117
@@ -2505,9 +2542,6 @@ Partial Class DeepMainElegant
         Me.RBTN_SCODES_EDIT.Popup = Me.PopupMenu30
         Me.SPLT_Settlements.Popup = Me.PopupMenu55
         Me.DRP_Supports.Popup = Me.PopupMenu56
-    End Sub
-
-    Private Sub InitializeComponentPart8()
         Me.DRP_Loads.Popup = Me.PopupMenu57
         Me.DRP_SCODES_USACE.Popup = Me.PopupMenu138
         Me.SPLT_AI_CHAT.Popup = Me.PopupMenu139
@@ -2519,6 +2553,41 @@ Partial Class DeepMainElegant
         Me.SPLT_HDD_2D.Popup = Me.PopupMenu131
         Me.SPLIT_AI_EXC.Popup = Me.PopupMenu132
         Me.DRP_HDD_STRESS_CHECKS.Popup = Me.PopupMenu133
+        Me.RibbonDrop_EQ_Method.Popup = Me.PopupMenu1
+        Me.RBTN_EQ_PAR_Water.Popup = Me.PopupMenu2
+        Me.RibbonDrop_AnalysisType.Popup = Me.PopupMenu3
+        Me.RibbonDrop_DrainedMode.Popup = Me.PopupMenu6
+        Me.RibbonDrop_WaterMode.Popup = Me.PopupMenu7
+        Me.RibbonDrop_Drive_FrictionMode.Popup = Me.PopupMenu8
+        Me.RibbonDrop_RES_FrictionMode.Popup = Me.PopupMenu9
+        Me.RibbonDrop_Drive_FrictionMode2.Popup = Me.PopupMenu10
+        Me.RibbonDrop_RES_FrictionMode2.Popup = Me.PopupMenu11
+        Me.RibbonDrop_Drive.Popup = Me.PopupMenu12
+        Me.RibbonDrop_SupportModel.Popup = Me.PopupMenu13
+        Me.RibbonDropDown_Cantilever.Popup = Me.PopupMenu14
+        Me.RibbonDrop_DR_BelowSub.Popup = Me.PopupMenu15
+        Me.RibbonDrop_Resist.Popup = Me.PopupMenu16
+        Me.RibbonDrop_Wall1_D.Popup = Me.PopupMenu17
+        Me.RibbonDrop_Wall2_D.Popup = Me.PopupMenu18
+        Me.btnSoilTypes2.Popup = Me.PopupMenu19
+        Me.RibbonDrop_SteelCode_Allow.Popup = Me.PopupMenu20
+        Me.RBTN_CONC_Code.Popup = Me.PopupMenu21
+        Me.RibbonDrop_SurfaceOptions.Popup = Me.PopupMenu22
+        Me.RDROP_AutoTB.Popup = Me.PopupMenu23
+        Me.RDROP_STR_Standard.Popup = Me.PopupMenu24
+        Me.RDROP_Legend.Popup = Me.PopupMenu26
+        Me.MNU_DIS_PRESSURES.Popup = Me.PopupMenu27
+        Me.MNU_DIS_MOM_SHEAR.Popup = Me.PopupMenu28
+        Me.BTN_SLP_ANALYSIS_OPT.Popup = Me.PopupMenu33
+        Me.BTN_SLP_CENTER_OPT.Popup = Me.PopupMenu34
+        Me.BTN_SlopeSurfaceType.Popup = Me.PopupMenu35
+        Me.BTN_SLP_RAD_OPT.Popup = Me.PopupMenu36
+        Me.BTN_TableSoilNails.Popup = Me.PopupMenu39
+        Me.SPLT_SENSOR_RESULTS.Popup = Me.PopupMenu79
+        Me.SPLT_RES_FEM3D_SOIL.Popup = Me.PopupMenu113
+        Me.SPLT_RES_FEM3D_SUPPORTS.Popup = Me.PopupMenu114
+        Me.SPLT_RES_FEM3D_WALLS.Popup = Me.PopupMenu118
+        Me.SplitButton3.Popup = Me.PopupMenu62
     End Sub
 
 End Class
