@@ -5,13 +5,15 @@ Imports DEEPEX2014
 ''' check (VersionRelease False, as the development build sets it), the program's Sub Main builds the
 ''' main window, which shows itself modally. A timer answers the first start's dialogs as a user
 ''' does (the country settings and the analysis method with their defaults, the getting-started
-''' choice closed), then reads what the main window shows, prints it and closes it (not saving the
+''' choice closed), then reads what the main window shows (each ribbon tab it offers: its groups and
+''' buttons), prints it and closes it (not saving the
 ''' new project when asked); the program then ends by itself. Any other window that comes up is
 ''' printed and ends the run with exit code 2.
 ''' </summary>
 Module MainWindowRun
 
     Private WithEvents Probe As New Timer With {.Interval = 1000}
+    Private Const WindowWidth = 1280
     Private Answer As Threading.Timer
 
     <STAThread()>
@@ -54,6 +56,25 @@ Module MainWindowRun
                           Ribbon.TabPages.Count, All.OfType(Of Elegant.Ui.RibbonGroup)().Count(),
                           All.OfType(Of ButtonBase)().Count(), Tree.Created And Tree.Visible,
                           CType(Tree, TreeView).GetNodeCount(True), Drawing.Created And Drawing.Visible)
+        ' each tab the ribbon offers, as a user opens it: its groups and the buttons of those that
+        ' show, and how many of those buttons lie outside the page (cut off at the window's size)
+        For Each Page As TabPage In Ribbon.TabPages
+            Ribbon.SelectedTab = Page
+            Page.PerformLayout()
+            Dim Groups = Page.Controls.OfType(Of Elegant.Ui.RibbonGroup)().Where(Function(g) g.Visible).ToList()
+            For Each G In Groups
+                G.PerformLayout()
+            Next
+            Dim Buttons = Groups.SelectMany(Function(g) Descendants(g).OfType(Of ButtonBase)().Where(Function(b) b.Visible).
+                                             Select(Function(b) Page.RectangleToClient(b.RectangleToScreen(b.ClientRectangle)))).ToList()
+            ' the page as wide as it is at the window's own size (1280 wide), which a smaller screen clips
+            Dim Area = Page.ClientRectangle
+            Area.Width += WindowWidth - W.Width
+            Console.WriteLine("RIBBONTAB {0}|groups={1}|buttons={2}|cut={3}|captions={4}|width={5}/{6}", Page.Text, Groups.Count, Buttons.Count,
+                              Buttons.Where(Function(r) Not Area.Contains(r)).Count(),
+                              String.Join(",", Groups.Select(Function(g) g.Text & ":" & g.Width)),
+                              Groups.Select(Function(g) g.Right).DefaultIfEmpty(0).Max(), Area.Width)
+        Next
         AddHandler W.FormClosed, Sub() Console.WriteLine("MAINWINDOW closed")
         ' Closing asks whether to save the project, in a message box that runs inside this tick: the
         ' answer is posted to the window's thread.

@@ -27,6 +27,15 @@ Public Class MainWindowTests
             Assert.Equal("True", V("tree"))
             Assert.True(CInt(V("treenodes")) > 0, Line)
             Assert.Equal("True", V("drawing"))
+            ' no tab a user is offered is empty, and every button it shows lies within the window
+            Dim Tabs = Output.Result.Split({vbLf}, StringSplitOptions.None).Where(Function(L) L.StartsWith("RIBBONTAB ")).ToList()
+            Assert.Equal(CInt(V("tabs")), Tabs.Count)
+            For Each T In Tabs
+                Dim F = T.Trim().Split("|"c)
+                Assert.True(CInt(F(1).Split("="c)(1)) > 0 AndAlso CInt(F(2).Split("="c)(1)) > 0, T)
+                Assert.True(F(3) = "cut=0", T)
+                Assert.DoesNotContain("RibbonTabPage", F(0))
+            Next
             Assert.Contains("MAINWINDOW closed", Output.Result)
             Assert.Equal(0, P.ExitCode)
         End Using

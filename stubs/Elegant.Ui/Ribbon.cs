@@ -110,7 +110,16 @@ namespace Elegant.Ui
             if (Width != w) Width = w;
         }
         static int TextRenderer(string s) => string.IsNullOrEmpty(s) ? 0 : WF.TextRenderer.MeasureText(s, WF.Control.DefaultFont).Width;
-        protected override void OnControlAdded(WF.ControlEventArgs e) { base.OnControlAdded(e); e.Control.VisibleChanged += (s, a) => PerformLayout(); e.Control.SizeChanged += (s, a) => PerformLayout(); }
+        protected override void OnControlAdded(WF.ControlEventArgs e)
+        {
+            base.OnControlAdded(e);
+            // a button or label is as wide as its caption, so that the caption is read whole
+            if (e.Control is WF.Label l) l.AutoSize = true;
+            // a box in a ribbon group is narrow, as the library draws it
+            if ((e.Control is WF.TextBoxBase || e.Control is WF.ComboBox || e.Control is WF.UpDownBase) && e.Control.Width > 80) e.Control.Width = 80;
+            if (e.Control is WF.ButtonBase b) { b.AutoSize = true; b.MinimumSize = new Size(0, 23); b.MaximumSize = new Size(0, 23); }
+            e.Control.VisibleChanged += (s, a) => PerformLayout(); e.Control.SizeChanged += (s, a) => PerformLayout();
+        }
         protected override void OnPaint(WF.PaintEventArgs e)
         {
             base.OnPaint(e);

@@ -25,7 +25,7 @@ Partial Class DeepMainElegant
 
     Private Sub InitializeComponentPart1()
         Me.Ribbon1 = New Elegant.Ui.Ribbon() With {.Name = "Ribbon1"}
-        Me.RibbonTabPage6 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage6", .Text = "Help"}
+        Me.RibbonTabPage6 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage6", .Text = "Settings and help"}
         Me.RibbonTabPage1 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage1", .Text = "Project"}
         Me.panelInfo = New Elegant.Ui.RibbonGroup() With {.Name = "panelInfo", .Text = "Project"}
         Me.RibbonTabPage2 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage2", .Text = "Batch tests"}
@@ -103,32 +103,32 @@ Partial Class DeepMainElegant
         Me.RibbonDropDown_Cantilever = New Elegant.Ui.DropDown() With {.Name = "RibbonDropDown_Cantilever", .Text = "Down Cantilever", .Tag = "Down Cantilever: "}
         Me.RBTN_StageMethods = New Elegant.Ui.Button() With {.Name = "RBTN_StageMethods", .Text = "StageMethods"}
         Me.RibbonGroup_Results_Stability = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_Results_Stability", .Text = "Stability"}
-        Me.RBTN_Results_WallFS = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_WallFS", .Text = "Results WallFS"}
-        Me.RBTN_Results_Global = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Global", .Text = "Results Global"}
-        Me.RBTN_Results_GlobalContours = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_GlobalContours", .Text = "Results GlobalContours"}
-        Me.RBTN_Results_GlobalSlices = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_GlobalSlices", .Text = "Results GlobalSlices"}
+        Me.RBTN_Results_WallFS = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_WallFS", .Text = "WallFS"}
+        Me.RBTN_Results_Global = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Global", .Text = "Global"}
+        Me.RBTN_Results_GlobalContours = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_GlobalContours", .Text = "GlobalContours"}
+        Me.RBTN_Results_GlobalSlices = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_GlobalSlices", .Text = "GlobalSlices"}
         Me.RBTN_Results_Moment = New Elegant.Ui.RibbonGroup() With {.Name = "RBTN_Results_Moment", .Text = "Wall results"}
-        Me.RBTN_Results_WallM = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_WallM", .Text = "Results WallM"}
-        Me.RBTN_Results_Shear = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Shear", .Text = "Results Shear"}
-        Me.RBTN_Results_Displacement = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Displacement", .Text = "Results Displacement"}
-        Me.RBTN_Results_SupportR = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_SupportR", .Text = "Results SupportR"}
+        Me.RBTN_Results_WallM = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_WallM", .Text = "WallM"}
+        Me.RBTN_Results_Shear = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Shear", .Text = "Shear"}
+        Me.RBTN_Results_Displacement = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Displacement", .Text = "Displacement"}
+        Me.RBTN_Results_SupportR = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_SupportR", .Text = "SupportR"}
         Me.RibbonGroup36 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup36", .Text = "Pressures"}
-        Me.RBTN_Results_Sht_Wall = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Sht_Wall", .Text = "Results Sht Wall"}
-        Me.RBTN_Results_Svt_Wall = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Svt_Wall", .Text = "Results Svt Wall"}
-        Me.RBTN_Results_Sve_Wall = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Sve_Wall", .Text = "Results Sve Wall"}
-        Me.RBTN_Results_q = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_q", .Text = "Results q"}
-        Me.RBTN_Results_EQ = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_EQ", .Text = "Results EQ"}
-        Me.RBTN_Results_Uwall = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Uwall", .Text = "Results Uwall"}
+        Me.RBTN_Results_Sht_Wall = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Sht_Wall", .Text = "Sht Wall"}
+        Me.RBTN_Results_Svt_Wall = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Svt_Wall", .Text = "Svt Wall"}
+        Me.RBTN_Results_Sve_Wall = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Sve_Wall", .Text = "Sve Wall"}
+        Me.RBTN_Results_q = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_q", .Text = "q"}
+        Me.RBTN_Results_EQ = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_EQ", .Text = "EQ"}
+        Me.RBTN_Results_Uwall = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Uwall", .Text = "Uwall"}
         Me.RibbonGroup_Results_SoilMass = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_Results_SoilMass", .Text = "Soil mass"}
-        Me.RBTN_Results_Ucontours = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Ucontours", .Text = "Results Ucontours"}
-        Me.RBTN_Results_Whead = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Whead", .Text = "Results Whead"}
-        Me.RBTN_Results_WaterGrid = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_WaterGrid", .Text = "Results WaterGrid"}
-        Me.RBTN_Results_UpliftFS = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_UpliftFS", .Text = "Results UpliftFS"}
-        Me.RBTN_Results_SVTcontours = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_SVTcontours", .Text = "Results SVTcontours"}
-        Me.RBTN_Results_SveContours = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_SveContours", .Text = "Results SveContours"}
+        Me.RBTN_Results_Ucontours = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Ucontours", .Text = "Ucontours"}
+        Me.RBTN_Results_Whead = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Whead", .Text = "Whead"}
+        Me.RBTN_Results_WaterGrid = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_WaterGrid", .Text = "WaterGrid"}
+        Me.RBTN_Results_UpliftFS = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_UpliftFS", .Text = "UpliftFS"}
+        Me.RBTN_Results_SVTcontours = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_SVTcontours", .Text = "SVTcontours"}
+        Me.RBTN_Results_SveContours = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_SveContours", .Text = "SveContours"}
         Me.RibbonGroup38 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup38", .Text = "Envelope"}
-        Me.RBTN_Results_ShowMinMax = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_ShowMinMax", .Text = "Results ShowMinMax"}
-        Me.RBTN_Results_Envelope = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Envelope", .Text = "Results Envelope"}
+        Me.RBTN_Results_ShowMinMax = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_ShowMinMax", .Text = "ShowMinMax"}
+        Me.RBTN_Results_Envelope = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Envelope", .Text = "Envelope"}
         Me.RibbonGroup44 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup44", .Text = "Calculate"}
         Me.RibbonGroup45 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup45", .Text = "Summary"}
         Me.RBTN_ShowWarnings = New Elegant.Ui.Button() With {.Name = "RBTN_ShowWarnings", .Text = "ShowWarnings"}
@@ -406,9 +406,9 @@ Partial Class DeepMainElegant
         Me.LAB_L2 = New Elegant.Ui.Label() With {.Name = "LAB_L2", .Text = "L2"}
         Me.LAB_L5 = New Elegant.Ui.Label() With {.Name = "LAB_L5", .Text = "L5"}
         Me.RibbonGroupPanel46 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel46", .Text = "Cost results"}
-        Me.RBTN_Results_Cost = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Cost", .Text = "Results Cost"}
-        Me.RBTN_Results_Time = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Time", .Text = "Results Time"}
-        Me.RBTN_Results_Tables = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Tables", .Text = "Results Tables"}
+        Me.RBTN_Results_Cost = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Cost", .Text = "Cost"}
+        Me.RBTN_Results_Time = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Time", .Text = "Time"}
+        Me.RBTN_Results_Tables = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Tables", .Text = "Tables"}
         Me.PopupMenu24 = New Elegant.Ui.PopupMenu()
         Me.RBTM_STR_Standard_0 = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_0", .Text = "STR Standard 0"}
         Me.RBTM_STR_Standard_1 = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_1", .Text = "STR Standard 1"}
@@ -421,7 +421,7 @@ Partial Class DeepMainElegant
         Me.Label2 = New Elegant.Ui.Label() With {.Name = "Label2", .Text = "Label2"}
         Me.LAB_CenterEL = New Elegant.Ui.Label() With {.Name = "LAB_CenterEL", .Text = "CenterEL"}
         Me.Label8 = New Elegant.Ui.Label() With {.Name = "Label8", .Text = "Label8"}
-        Me.RBTN_Results_Settlement = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Settlement", .Text = "Results Settlement"}
+        Me.RBTN_Results_Settlement = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Settlement", .Text = "Settlement"}
         Me.RibbonGroup1 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup1", .Text = "Display"}
         Me.RDROP_Legend = New Elegant.Ui.DropDown() With {.Name = "RDROP_Legend", .Text = "RDROP Legend"}
         Me.MNU_DIS_MOM_SHEAR = New Elegant.Ui.DropDown() With {.Name = "MNU_DIS_MOM_SHEAR", .Text = "DIS MOM SHEAR"}
@@ -939,7 +939,7 @@ Partial Class DeepMainElegant
         Me.RBTM_Water_Balance = New Elegant.Ui.Button() With {.Name = "RBTM_Water_Balance", .Text = "Water Balance"}
         Me.BTN_CODEMODE_ASD1989 = New Elegant.Ui.Button() With {.Name = "BTN_CODEMODE_ASD1989", .Text = "CODEMODE ASD1989"}
         Me.BTN_TEST_PASSIVE_CUSTOM = New Elegant.Ui.Button() With {.Name = "BTN_TEST_PASSIVE_CUSTOM", .Text = "TEST PASSIVE CUSTOM"}
-        Me.RBTN_Results_SHapparent = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_SHapparent", .Text = "Results SHapparent"}
+        Me.RBTN_Results_SHapparent = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_SHapparent", .Text = "SHapparent"}
         Me.Separator99 = New Elegant.Ui.Separator() With {.Name = "Separator99"}
         Me.TOG_Drive_Use3D = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Drive_Use3D", .Text = "Drive Use3D"}
         Me.BTN_3D_PressureSearchOptions = New Elegant.Ui.Button() With {.Name = "BTN_3D_PressureSearchOptions", .Text = "3D PressureSearchOptions"}
@@ -959,7 +959,7 @@ Partial Class DeepMainElegant
         Me.TOG_NetWaterPressures = New Elegant.Ui.ToggleButton() With {.Name = "TOG_NetWaterPressures", .Text = "NetWaterPressures"}
         Me.ButtonGenerateTriangles = New System.Windows.Forms.Button() With {.Name = "ButtonGenerateTriangles", .Text = "ButtonGenerateTriangles", .Location = New System.Drawing.Point(3, 3)}
         Me.TOG_SLP_ANAL_ORDINARY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLP_ANAL_ORDINARY", .Text = "SLP ANAL ORDINARY"}
-        Me.RBTN_Results_ShTotal = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_ShTotal", .Text = "Results ShTotal"}
+        Me.RBTN_Results_ShTotal = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_ShTotal", .Text = "ShTotal"}
         Me.Separator106 = New Elegant.Ui.Separator() With {.Name = "Separator106"}
         Me.BTN_SLP_CENTER_PT_LOW_SUPPORT = New Elegant.Ui.Button() With {.Name = "BTN_SLP_CENTER_PT_LOW_SUPPORT", .Text = "SLP CENTER PT LOW SUPPORT"}
         Me.BTN_SLP_CENTER_PT_LOW_SUPPORT_R = New Elegant.Ui.Button() With {.Name = "BTN_SLP_CENTER_PT_LOW_SUPPORT_R", .Text = "SLP CENTER PT LOW SUPPORT R"}
@@ -999,8 +999,8 @@ Partial Class DeepMainElegant
         Me.TOG_FEM_SVT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_SVT", .Text = "FEM SVT"}
         Me.TOG_FEM_SVE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_SVE", .Text = "FEM SVE"}
         Me.TOG_FEM_MESH = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_MESH", .Text = "FEM MESH"}
-        Me.RibbonTabPage3 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage3", .Text = "Reports and view"}
-        Me.RibbonTabPage4 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage4", .Text = "Cost and schedule"}
+        Me.RibbonTabPage3 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage3", .Text = "View"}
+        Me.RibbonTabPage4 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage4", .Text = "Reports, cost and schedule"}
         Me.RibbonTabPage8 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage8", .Text = "Result views"}
         Me.TOG_FEM_ShE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_ShE", .Text = "FEM ShE"}
         Me.TOG_FEM_SHEAR = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_SHEAR", .Text = "FEM SHEAR"}
@@ -1175,7 +1175,7 @@ Partial Class DeepMainElegant
         Me.Separator133 = New Elegant.Ui.Separator() With {.Name = "Separator133"}
         Me.Separator134 = New Elegant.Ui.Separator() With {.Name = "Separator134"}
         Me.BTN_WaveOptions = New Elegant.Ui.Button() With {.Name = "BTN_WaveOptions", .Text = "WaveOptions"}
-        Me.RBTN_Results_WavePressures = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_WavePressures", .Text = "Results WavePressures"}
+        Me.RBTN_Results_WavePressures = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_WavePressures", .Text = "WavePressures"}
         Me.BTN_WAVE_OPTS = New Elegant.Ui.Button() With {.Name = "BTN_WAVE_OPTS", .Text = "WAVE OPTS"}
         Me.BTN_InsertWallOnLeft = New Elegant.Ui.Button() With {.Name = "BTN_InsertWallOnLeft", .Text = "InsertWallOnLeft"}
         Me.BTN_SCODES_GEN_BS_6349 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_BS_6349", .Text = "SCODES GEN BS 6349"}
@@ -1460,7 +1460,7 @@ Partial Class DeepMainElegant
         Me.TOG_FEMQ_qx = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMQ_qx", .Text = "FEMQ qx"}
         Me.TOG_FEMQ_qy = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMQ_qy", .Text = "FEMQ qy"}
         Me.TOG_FEMQ_absq = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMQ_absq", .Text = "FEMQ absq"}
-        Me.RBTN_Results_CPHI = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_CPHI", .Text = "Results CPHI"}
+        Me.RBTN_Results_CPHI = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_CPHI", .Text = "CPHI"}
         Me.DRP_FEM_sprin = New Elegant.Ui.DropDown() With {.Name = "DRP_FEM_sprin", .Text = "FEM sprin"}
         Me.PopupMenu94 = New Elegant.Ui.PopupMenu()
         Me.TOG_FEMprin_s1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMprin_s1", .Text = "FEMprin s1"}
@@ -1924,10 +1924,10 @@ Partial Class DeepMainElegant
         Me.RBTN_SCODES_EDIT = New Elegant.Ui.SplitButton() With {.Name = "RBTN_SCODES_EDIT", .Text = "SCODES EDIT"}
         Me.Panel3 = New Elegant.Ui.Panel() With {.Name = "Panel3"}
         Me.Panel5 = New Elegant.Ui.Panel() With {.Name = "Panel5"}
-        Me.RBTN_Results_GlobalEnv = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_GlobalEnv", .Text = "Results GlobalEnv"}
-        Me.RBTN_Results_STR = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_STR", .Text = "Results STR"}
-        Me.RBTN_Results_WaterNet = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_WaterNet", .Text = "Results WaterNet"}
-        Me.RBTN_Results_Wlineload = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Wlineload", .Text = "Results Wlineload"}
+        Me.RBTN_Results_GlobalEnv = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_GlobalEnv", .Text = "GlobalEnv"}
+        Me.RBTN_Results_STR = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_STR", .Text = "STR"}
+        Me.RBTN_Results_WaterNet = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_WaterNet", .Text = "WaterNet"}
+        Me.RBTN_Results_Wlineload = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Wlineload", .Text = "Wlineload"}
         Me.SectionImages = New System.Windows.Forms.ImageList()
         Me.RibbonGroupDiagrams = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupDiagrams", .Text = "Diagrams"}
         Me.MNU_DIS_M_Gradient = New Elegant.Ui.Button() With {.Name = "MNU_DIS_M_Gradient", .Text = "DIS M Gradient"}
@@ -2049,8 +2049,8 @@ Partial Class DeepMainElegant
         Me.TOG_ShowVcap = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ShowVcap", .Text = "ShowVcap"}
         Me.Separator27 = New Elegant.Ui.Separator() With {.Name = "Separator27"}
         Me.TOG_ConsiderServiceConc = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ConsiderServiceConc", .Text = "ConsiderServiceConc"}
-        Me.RBTN_Results_Axial = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Axial", .Text = "Results Axial"}
-        Me.RBTN_Results_iHYD = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_iHYD", .Text = "Results iHYD"}
+        Me.RBTN_Results_Axial = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Axial", .Text = "Axial"}
+        Me.RBTN_Results_iHYD = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_iHYD", .Text = "iHYD"}
         Me.BTN_STRC_ITA = New Elegant.Ui.Button() With {.Name = "BTN_STRC_ITA", .Text = "STRC ITA"}
         Me.Separator28 = New Elegant.Ui.Separator() With {.Name = "Separator28"}
         Me.TOG_CodesShowIndividual = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CodesShowIndividual", .Text = "CodesShowIndividual"}
@@ -2141,113 +2141,109 @@ Partial Class DeepMainElegant
         Me.SPLT_Reports = New Elegant.Ui.SplitButton() With {.Name = "SPLT_Reports", .Text = "Reports"}
         Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Ribbon1, Me._PanelMain})
         Me.Ribbon1.TabPages.AddRange(New System.Windows.Forms.TabPage() {Me.RibbonTabPage1, Me.RibbonTabPage5, Me.RibbonTabPage9, Me.RibbonTabPage11, Me.RibbonTabPage12, Me.RibbonTabPage10, Me.RibbonTabPage13, Me.RibbonTabPage14, Me.RibbonTabPage7, Me.RibbonTabPage8, Me.RibbonTabPage3, Me.RibbonTabPage4, Me.RibbonTabPageOptimize, Me.RibbonSlope, Me.RibbonTabPageMSE, Me.TabSensitivity, Me.TabMonitoring, Me.RibbonTab3D, Me.RibbonTabPageFEM3D, Me.BTN_SOE_AI_OPTS, Me.RibbonTabPage6, Me.RibbonTabPage2})
-        Me.RibbonTabPage1.Controls.AddRange(New System.Windows.Forms.Control() {Me.panelInfo, Me.RibbonGroupPanel1, Me.RibbonGroup54, Me.RibbonGroup44, Me.RibbonGroup45, Me.RibbonGroup13, Me.RibbonGroup7, Me.RibbonGroup23, Me.RibbonGroup_ACT})
-        Me.RibbonTabPage5.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroupPanel25, Me.RibbonGroupPanel32, Me.RibbonGroupPanel19, Me.RibbonGroupPanel7, Me.RibbonGroupPanel16})
-        Me.RibbonTabPage9.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup16, Me.RibbonGroup8, Me.RibbonGroup27, Me.RibbonGroup4})
-        Me.RibbonTabPage11.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup30, Me.RibbonGroupPanel18, Me.RibbonGroupPanel17, Me.RibbonGroup55, Me.RibbonGroup9})
+        Me.RibbonTabPage1.Controls.AddRange(New System.Windows.Forms.Control() {Me.panelInfo, Me.RibbonGroupPanel1, Me.RibbonGroup54, Me.RibbonGroup44, Me.Ribbon_Scracth, Me.RibbonGroup_ACT})
+        Me.RibbonTabPage5.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroupPanel25, Me.RibbonGroupPanel32, Me.RibbonGroupPanel19, Me.RibbonGroupPanel7, Me.RibbonGroup22})
+        Me.RibbonTabPage9.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup16, Me.RibbonGroup8, Me.RibbonGroup27, Me.RibbonGroupPanel16})
+        Me.RibbonTabPage11.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup30, Me.RibbonGroup55, Me.RibbonGroup9, Me.RibbonGroupPanel17})
         Me.RibbonTabPage12.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroupPanel_EQ1, Me.RibbonGroupPanel_EQ2, Me.RibbonGroupPanel_EQ3, Me.RibbonGroupPanel_EQ4, Me.RibbonGroupPanel_EQ5})
-        Me.RibbonTabPage10.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup_Conventional_Methods, Me.RibbonGroupPanel_WallFriction, Me.RibbonGroupPanel24, Me.RibbonGroup_Conventional_WallEmbed, Me.RibbonGroup_Conventional_Basal, Me.RibbonGroup_Conventional_OptimizeToe, Me.RibbonGroup28})
-        Me.RibbonTabPage13.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroupBefRawData, Me.RibbonGroup_Paratie_Zcut, Me.RGROUP_PARATIE_FS, Me.RibbonGroup53, Me.RibbonGroup6, Me.RibbonGroup26})
-        Me.RibbonTabPage14.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup29, Me.RibbonGroup60, Me.RibbonGroup5, Me.GROUP_Cracking, Me.RibbonGroup_PileSettings})
-        Me.RibbonTabPage7.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup_Results_Stability, Me.RBTN_Results_Moment, Me.RibbonGroup36, Me.RibbonGroup_Results_SoilMass, Me.RibbonGroup38, Me.RibbonGroup2, Me.RibbonGroup3})
-        Me.RibbonTabPage8.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup1, Me.RibbonGroupDiagrams, Me.RibbonGroupFEM, Me.Ribbon_Dynamic_PostProcess, Me.Group_UserGraphs})
-        Me.RibbonTabPage3.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup46, Me.RibbonGroup34W, Me.RibbonGroup61, Me.RibbonGroup62, Me.RibbonGroup63, Me.RibbonGroup64, Me.RibbonGroup65})
+        Me.RibbonTabPage10.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup_Conventional_Methods, Me.RibbonGroupPanel24, Me.RibbonGroup_Conventional_WallEmbed, Me.RibbonGroup_Conventional_Basal, Me.RibbonGroup_Conventional_OptimizeToe, Me.RibbonGroup28})
+        Me.RibbonTabPage13.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroupPanel18, Me.RibbonGroupBefRawData, Me.RibbonGroup_Paratie_Zcut, Me.RGROUP_PARATIE_FS, Me.RibbonGroupPanel_WallFriction, Me.RibbonGroup53, Me.RibbonGroup6})
+        Me.RibbonTabPage14.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup29, Me.RibbonGroup60, Me.RibbonGroup5, Me.GROUP_Cracking, Me.RibbonGroup_PileSettings, Me.RibbonGroup4})
+        Me.RibbonTabPage7.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup_Results_Stability, Me.RBTN_Results_Moment, Me.RibbonGroup36, Me.RibbonGroup_Results_SoilMass, Me.RibbonGroup45})
+        Me.RibbonTabPage8.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup1, Me.RibbonGroup38, Me.RibbonGroup2, Me.RibbonGroup3, Me.RibbonGroupDiagrams, Me.RibbonGroupFEM, Me.Ribbon_Dynamic_PostProcess, Me.Group_UserGraphs})
+        Me.RibbonTabPage3.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup61, Me.RibbonGroup62, Me.RibbonGroup63, Me.RibbonGroup64, Me.RibbonGroup65})
     End Sub
 
     Private Sub InitializeComponentPart7()
-        Me.RibbonTabPage4.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup66, Me.RibbonGroup58, Me.RibbonGroupPanel46})
+        Me.RibbonTabPage4.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup46, Me.RibbonGroup34W, Me.RibbonGroup66, Me.RibbonGroup58, Me.RibbonGroupPanel46})
         Me.RibbonTabPageOptimize.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup17, Me.RibbonGroup18, Me.Group_GEO_OPT, Me.RibbonGroup19, Me.RibbonGroup56})
-        Me.RibbonSlope.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup48, Me.Ribbon_SLP_Draw, Me.RGROUP_DRAW_AUTO2, Me.RibbonGroup20, Me.Ribbon_SlopeCode, Me.RibbonGroup21, Me.RibbonGroup22, Me.Ribbon_SlopeCalculate, Me.Ribbon_Scracth, Me.RibbonGroup24})
+        Me.RibbonSlope.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup48, Me.Ribbon_SLP_Draw, Me.RGROUP_DRAW_AUTO2, Me.RibbonGroup20, Me.Ribbon_SlopeCode, Me.RibbonGroup21, Me.Ribbon_SlopeCalculate, Me.RibbonGroup24})
         Me.RibbonTabPageMSE.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup25, Me.RibbonGroupMSE, Me.RibbonGroup33MSE})
         Me.TabSensitivity.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup10, Me.RIB_sensitivityResults, Me.RibbonGroup12})
         Me.TabMonitoring.Controls.AddRange(New System.Windows.Forms.Control() {Me.RGB_SiteMaster, Me.RibbonGroup_INCL_Results, Me.RibbonGroupTimeline})
         Me.RibbonTab3D.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroupMAP, Me.RibbonGroupSUR, Me.RibbonGroup113DSUP, Me.RibbonGroup11, Me.RibbonGroup3DGEN, Me.RibbonGroup32, Me.RibbonGroup33STC, Me.RGB_TunnelsFS, Me.RibbonGroup59})
         Me.RibbonTabPageFEM3D.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroupFEM3D_OPTS, Me.RibbonGroup33_FEM_VIEW, Me.RibbonGroup33, Me.RibbonGroup3D_FEMRES, Me.RibbonGroup33FEM3DSL, Me.RibbonGroup34UNDO})
         Me.BTN_SOE_AI_OPTS.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup34_AI_OPTS, Me.RibbonGroup31})
-        Me.RibbonTabPage6.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup15, Me.RibbonGroup14})
+        Me.RibbonTabPage6.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup13, Me.RibbonGroup7, Me.RibbonGroup23, Me.RibbonGroup15, Me.RibbonGroup14})
         Me.RibbonTabPage2.Controls.AddRange(New System.Windows.Forms.Control() {Me.GRB_BatchOptions})
         Me.panelInfo.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnProjectInfo, Me.BTN_MoveModel, Me.BTN_recentFiles, Me.listMeasurementUnits, Me.LAB_L5, Me.DropDown1, Me.BTN_ImportABIM})
         Me.RibbonGroupPanel1.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnDesignSectionInfo, Me.btnEditSection, Me.ListBoringDS})
         Me.RibbonGroup54.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnDesignSectionView, Me.btnDesignSectionAdd, Me.btnDeleteSection, Me.buttonAddBlankDS, Me.btnMoveUp, Me.btnMoveDown})
-        Me.RibbonGroup44.Controls.AddRange(New System.Windows.Forms.Control() {Me.LabelCalculate, Me.ButtonGroup2, Me.SPLT_Wizard2D, Me.BTN_Cancel, Me.TOG_EnableMultiThread, Me.BTN_StageCalculations})
-        Me.RibbonGroup45.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_ShowWarnings, Me.RBTN_ShowSummaryALL, Me.RBTN_ShowSummary})
-        Me.RibbonGroup13.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnSettings, Me.RBTN_Activate, Me.listLanguages, Me.TOG_Speech, Me.PAN_SPEECH, Me.BTN_MODS, Me.BTN_StartSettings})
-        Me.RibbonGroup7.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label18, Me.Button1})
-        Me.RibbonGroup23.Controls.AddRange(New System.Windows.Forms.Control() {Me.DropSave, Me.DropOpen})
+        Me.RibbonGroup44.Controls.AddRange(New System.Windows.Forms.Control() {Me.ButtonGroup2, Me.SPLT_Wizard2D, Me.BTN_Cancel})
+        Me.Ribbon_Scracth.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_OpenScratch})
         Me.RibbonGroup_ACT.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_CloseProgram})
         Me.RibbonGroupPanel25.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnSoilTypes2, Me.RBTN_EditBoring2, Me.BTN_SoilChangeCommands, Me.RBTN_StatisticalSoilParam, Me.CHK_UseSoilBond, Me.SPL_BORING_SHOW})
         Me.RibbonGroupPanel32.Controls.AddRange(New System.Windows.Forms.Control() {Me.editEditWall1, Me.btnEditWall2B, Me.DropDown2, Me.BTN_STR_MatChange2, Me.MNU_UseRightWall, Me.TOG_NoWalls, Me.TOG_DrawBasementWall})
-        Me.RibbonGroupPanel19.Controls.AddRange(New System.Windows.Forms.Control() {Me.RTXT_SurfaceEL_EL, Me.RTXT_SurfaceEL_Center, Me.RTXT_SurfaceEL_R, Me.Separator6, Me.RibbonDrop_SurfaceOptions, Me.Panel8, Me.Label2, Me.LAB_CenterEL, Me.Label8})
-        Me.RibbonGroupPanel7.Controls.AddRange(New System.Windows.Forms.Control() {Me.RTXT_Water_Left, Me.RTXT_Water_Center, Me.RTXT_Water_Right, Me.RibbonDrop_WaterMode, Me.RibbonDrop_DrainedMode, Me.btnWater, Me.Panel7, Me.LAB_W_L, Me.LAB_W_C, Me.LAB_W_R, Me.Label1})
-        Me.RibbonGroupPanel16.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_Stage_Add, Me.DRP_STAGES_DEL, Me.btnToolExcavate2, Me.btnToolBackfill2, Me.Separator45})
+        Me.RibbonGroupPanel19.Controls.AddRange(New System.Windows.Forms.Control() {Me.RTXT_SurfaceEL_EL, Me.RTXT_SurfaceEL_Center, Me.RTXT_SurfaceEL_R, Me.Separator6, Me.RibbonDrop_SurfaceOptions, Me.Label2, Me.LAB_CenterEL, Me.Label8})
+        Me.RibbonGroupPanel7.Controls.AddRange(New System.Windows.Forms.Control() {Me.RTXT_Water_Left, Me.RTXT_Water_Center, Me.RTXT_Water_Right, Me.RibbonDrop_WaterMode, Me.RibbonDrop_DrainedMode, Me.btnWater, Me.LAB_W_L, Me.LAB_W_C, Me.LAB_W_R, Me.Label1})
+        Me.RibbonGroup22.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_ImportDXF, Me.BTN_CPT})
         Me.RibbonGroup16.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnAddStripSurcharge2, Me.btnAddSurfaceLineLoad, Me.btnAddWallSurcharge2, Me.btnAddWallLineLoad2, Me.btnDrawMoment2, Me.btnAddPrescribed2, Me.Separator75, Me.btnAddBuilding2, Me.btnDrawFooting2, Me.btnAdd3Dsurcharge, Me.Separator77, Me.SeparatorLoadAdvanced, Me.RBTN_ElasticLoadOoptions2, Me.DRP_Loads, Me.TOG_ADD_TRAIN_LOAD})
         Me.RibbonGroup8.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnAddTieback3, Me.btnAddStrut3, Me.btnAddRaker2, Me.btnAddSlab2, Me.btnAddFixed2, Me.btnAddSpring2, Me.btnAddWalerSupport2, Me.btnAddHeelblock2, Me.btnDrawWalerBeam2, Me.Separator43})
         Me.RibbonGroup27.Controls.AddRange(New System.Windows.Forms.Control() {Me.DRP_Supports, Me.RDROP_AutoTB, Me.SPLT_TIEBACK_STR_MODE, Me.TOG_CNmethodStiffness, Me.TOG_SupportElements, Me.TOG_IGNORE_SUP_ELEMENTS})
-        Me.RibbonGroup4.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLT_LoadComb, Me.PANEL_LoadComb, Me.CHK_UseLC, Me.CBX_LoadCombs, Me.Label3})
-        Me.RibbonGroup30.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonDrop_AnalysisType, Me.DRP_ProblemType, Me.LabelMeshDelta, Me.TXT_DeltaZ, Me.LAB_L2, Me.ButtonGroupMeshDeltaValue})
-        Me.RibbonGroupPanel18.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPL_AdvancedNLoptions, Me.SPLT_NL_Arching, Me.TOG_UseRowesMethod, Me.TOG_NetWaterPressures, Me.TOG_Clough, Me.TOG_CloughUseMod, Me.TOG_Settle_Calc})
-        Me.RibbonGroupPanel17.Controls.AddRange(New System.Windows.Forms.Control() {Me.CBX_PileAnalysisProfile, Me.BTN_EditPileAnalysisProfile, Me.SPLT_BEARING_CAP, Me.TXT_FS_Shaft, Me.TXT_FS_Bearing})
+        Me.RibbonGroupPanel16.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_Stage_Add, Me.DRP_STAGES_DEL, Me.btnToolExcavate2, Me.btnToolBackfill2, Me.Separator45})
+        Me.RibbonGroup30.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonDrop_AnalysisType, Me.DRP_ProblemType, Me.TXT_DeltaZ, Me.LAB_L2})
         Me.RibbonGroup55.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_FEM_OPT, Me.BTN_FEM_STAGE_OPTIONS, Me.BTN_PassiveSofteningOpt, Me.BTN_SteppedWalls_Opt, Me.BTN_RollerLoads, Me.BTN_ImpactLoads, Me.BTN_EditBearingPlates, Me.BTN_UnsatOptions, Me.BTN_TransientParameters})
         Me.RibbonGroup9.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLT_TEST_ActiveWedges, Me.SPLT_THRUST, Me.DRP_ThrustMode, Me.SPLT_CPT, Me.SPLT_STATISTICAL_RES, Me.BTN_SOIL_EST_MAP_DOWN, Me.BTN_SOIL_EST_MAP_UP})
-        Me.RibbonGroupPanel_EQ1.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_UseSeismic, Me.LabelConventionalSeismic, Me.ButtonGroup5})
-        Me.RibbonGroupPanel_EQ2.Controls.AddRange(New System.Windows.Forms.Control() {Me.RTXT_EQ_Ax, Me.RTXT_EQ_Az, Me.ButtonGroupSeismAx, Me.ButtonGroupSeismicAz})
+        Me.RibbonGroupPanel17.Controls.AddRange(New System.Windows.Forms.Control() {Me.CBX_PileAnalysisProfile, Me.BTN_EditPileAnalysisProfile, Me.SPLT_BEARING_CAP, Me.TXT_FS_Shaft, Me.TXT_FS_Bearing})
+        Me.RibbonGroupPanel_EQ1.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_UseSeismic})
+        Me.RibbonGroupPanel_EQ2.Controls.AddRange(New System.Windows.Forms.Control() {Me.RTXT_EQ_Ax, Me.RTXT_EQ_Az})
         Me.RibbonGroupPanel_EQ3.Controls.AddRange(New System.Windows.Forms.Control() {Me.DRP_EQ_Mode_TwoWalls, Me.TOG_EQ_ActiveCFS, Me.TOG_EQ_MO_TO_ROCK, Me.BTN_HighSeismicCriteria})
         Me.RibbonGroupPanel_EQ4.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label4, Me.Label7, Me.Label5, Me.Label6, Me.RibbonDrop_EQ_Method, Me.RibbonButton6, Me.CHK_EQ_FromHexc, Me.RTXT_EQ_B, Me.RBTN_EQ_PAR_Water, Me.RBTN_EQ_EditParatie})
         Me.RibbonGroupPanel_EQ5.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_FEM_Seismic_Mode})
         Me.RibbonGroup_Conventional_Methods.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonDrop_Drive, Me.RibbonDrop_Resist, Me.RibbonDrop_DR_BelowSub, Me.RBTN_DriveFluidPressures, Me.RBTN_Kp_USER, Me.BTN_DRIVE_KaMULT, Me.BTN_MinDrivingPressures, Me.DRP_BEAM_LEM})
-        Me.RibbonGroupPanel_WallFriction.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonDrop_Drive_FrictionMode, Me.RibbonDrop_RES_FrictionMode, Me.RibbonDrop_Wall1_D, Me.RTXT_Wall1_D, Me.Separator4, Me.RibbonDrop_Drive_FrictionMode2, Me.RibbonDrop_RES_FrictionMode2, Me.RibbonDrop_Wall2_D, Me.RTXT_Wall2_D})
         Me.RibbonGroupPanel24.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonDrop_SupportModel, Me.RibbonDropDown_Cantilever, Me.RBTN_StageMethods})
-        Me.RibbonGroup_Conventional_WallEmbed.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLT_ToeFS, Me.LabelOptimizeWallEmb, Me.ButtonGroupWallEmb, Me.TXT_ToeMinFS_CANT, Me.TOG_FS_TIP_WEDGE, Me.TOG_TOE_FS_UseTipResistance, Me.TOG_FS_ROT_NETMETHOD})
-        Me.RibbonGroup_Conventional_Basal.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLT_Basal, Me.ButtonGroupBEFStability})
+        Me.RibbonGroup_Conventional_WallEmbed.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLT_ToeFS, Me.TXT_ToeMinFS_CANT, Me.TOG_FS_TIP_WEDGE, Me.TOG_TOE_FS_UseTipResistance, Me.TOG_FS_ROT_NETMETHOD})
+        Me.RibbonGroup_Conventional_Basal.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLT_Basal})
         Me.RibbonGroup_Conventional_OptimizeToe.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_Toe_AutoDesign, Me.TXT_ToeMinFS, Me.RTXT_TOE_DL})
         Me.RibbonGroup28.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_IgnorePassiveOverDepth, Me.BTN_Resist_PassiveSlope, Me.BTN_EditMaxPassivePressureLimit, Me.BTN_DR_UserPressureBelowGrade_Edit})
+        Me.RibbonGroupPanel18.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPL_AdvancedNLoptions, Me.SPLT_NL_Arching, Me.TOG_UseRowesMethod, Me.TOG_NetWaterPressures, Me.TOG_Clough, Me.TOG_CloughUseMod, Me.TOG_Settle_Calc})
         Me.RibbonGroupBefRawData.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_PAR_ShowInput, Me.RBTN_PAR_ShowOutput, Me.RBTN_PAR_ShowXYE, Me.CHK_Paratie_CopyToDirectory})
         Me.RibbonGroup_Paratie_Zcut.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_UseZcut, Me.TXT_Zcut})
         Me.RGROUP_PARATIE_FS.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_UseParatieConventionalFS})
-        Me.RibbonGroup53.Controls.AddRange(New System.Windows.Forms.Control() {Me.PAN_WALL_DELTA_DRIVE1, Me.LAB_WALL1_DELTA, Me.RTXT_Wall1_Ddrive, Me.PAN_WALL_DELTA_DRIVE2, Me.LAB_WALL2_DELTA, Me.RTXT_Wall2_Drive})
+        Me.RibbonGroupPanel_WallFriction.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonDrop_Drive_FrictionMode, Me.RibbonDrop_RES_FrictionMode, Me.RibbonDrop_Wall1_D, Me.RTXT_Wall1_D, Me.Separator4, Me.RibbonDrop_Drive_FrictionMode2, Me.RibbonDrop_RES_FrictionMode2, Me.RibbonDrop_Wall2_D, Me.RTXT_Wall2_D})
+        Me.RibbonGroup53.Controls.AddRange(New System.Windows.Forms.Control() {Me.LAB_WALL1_DELTA, Me.RTXT_Wall1_Ddrive, Me.LAB_WALL2_DELTA, Me.RTXT_Wall2_Drive})
         Me.RibbonGroup6.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_DoNotPerformWallSTR, Me.TOG_HideWallElementResults, Me.TOG_ShowTiebackDims, Me.TOG_ShearStrength})
-        Me.RibbonGroup26.Controls.AddRange(New System.Windows.Forms.Control() {Me.LabelCopyFileInWD, Me.ButtonGroup6})
         Me.RibbonGroup29.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonDrop_SCODE, Me.LABEL_SOILCODE, Me.SPL_CodeOptions, Me.RBTN_SCODES_EDIT, Me.SPLT_EC7_2023, Me.DRP_SCODES_USACE, Me.DRP_SCODES_CALTRANS, Me.DRP_HK_CODES, Me.DRP_CODES_CAN, Me.SPLT_CN_LoadCombs})
         Me.RibbonGroup60.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonDrop_SteelCode_Allow, Me.RDROP_STR_Standard, Me.RBTN_CONC_Code, Me.CHK_Use_WallFS, Me.CHK_IncludeAxial, Me.RTXT_Wall_STR_FS, Me.TOG_UsePlasticModulusSheetPiles})
         Me.RibbonGroup5.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_Use_Custom_FS_TBGEO, Me.TXT_Tieback_FS_Geo, Me.TXT_Tieback_FS_STR, Me.CHK_CalculateGEOaxial, Me.TOG_ShowMcap, Me.TOG_ShowVcap, Me.TOG_ConsiderServiceConc, Me.TOG_CodesShowIndividual, Me.TOG_IgnoreHoopAction})
         Me.GROUP_Cracking.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_UseLongTerm, Me.TXT_CrackLongTerm, Me.TXT_CrackShortTerm})
-        Me.RibbonGroup_PileSettings.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_PileSettings, Me.Separator72, Me.LAB_SoilNailTestQskin, Me.ButtonGroupSlopeNailsQ, Me.Panel10, Me.CHK_SoilNailTestQskin})
+        Me.RibbonGroup_PileSettings.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_PileSettings, Me.Separator72, Me.LAB_SoilNailTestQskin, Me.CHK_SoilNailTestQskin})
+        Me.RibbonGroup4.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLT_LoadComb, Me.CHK_UseLC, Me.CBX_LoadCombs, Me.Label3})
         Me.RibbonGroup_Results_Stability.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_Results_WallFS, Me.RBTN_Results_Global, Me.RBTN_Results_GlobalContours, Me.RBTN_Results_GlobalSlices})
         Me.RBTN_Results_Moment.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_Results_WallM, Me.RBTN_Results_Shear, Me.RBTN_Results_Displacement, Me.RBTN_Results_SupportR, Me.RBTN_Results_Axial, Me.RBTN_Results_ShTotal})
         Me.RibbonGroup36.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_Results_Sht_Wall, Me.RBTN_Results_Svt_Wall, Me.RBTN_Results_Sve_Wall, Me.RBTN_Results_q, Me.RBTN_Results_EQ, Me.RBTN_Results_Uwall, Me.RBTN_Results_SHapparent})
         Me.RibbonGroup_Results_SoilMass.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_Results_Ucontours, Me.RBTN_Results_Whead, Me.RBTN_Results_WaterGrid, Me.RBTN_Results_UpliftFS, Me.RBTN_Results_SVTcontours, Me.RBTN_Results_SveContours, Me.RBTN_Results_iHYD})
+        Me.RibbonGroup45.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_ShowWarnings, Me.RBTN_ShowSummaryALL, Me.RBTN_ShowSummary, Me.BTN_StageCalculations})
+        Me.RibbonGroup1.Controls.AddRange(New System.Windows.Forms.Control() {Me.RDROP_Legend, Me.MNU_DIS_MOM_SHEAR, Me.MNU_DIS_PRESSURES, Me.RDROP_DisplayResults, Me.TOG_DisplayRatiosAsDiagrams, Me.RBTN_ShowDiagrams})
         Me.RibbonGroup38.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_Results_ShowMinMax, Me.RBTN_Results_Envelope})
         Me.RibbonGroup2.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_Results_GlobalEnv, Me.RBTN_Results_STR, Me.RBTN_Results_WaterNet, Me.RBTN_Results_Wlineload, Me.RBTN_Results_Settlement, Me.BTN_ShowTransparent, Me.RBTN_Hoop_Force})
         Me.RibbonGroup3.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_RAT_COMB, Me.TOG_RAT_Moment, Me.TOG_RAT_Shear, Me.SPLT_Settlements})
-        Me.RibbonGroup1.Controls.AddRange(New System.Windows.Forms.Control() {Me.RDROP_Legend, Me.MNU_DIS_MOM_SHEAR, Me.MNU_DIS_PRESSURES, Me.RDROP_DisplayResults, Me.TOG_DisplayRatiosAsDiagrams, Me.RBTN_ShowDiagrams})
         Me.RibbonGroupDiagrams.Controls.AddRange(New System.Windows.Forms.Control() {Me.MNU_DIS_M_Gradient, Me.TOG_ShowGlobalAxes})
         Me.RibbonGroupFEM.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_FEM_Uwater, Me.TOG_FEM_WaterH, Me.TOG_FEM_SVT, Me.TOG_FEM_SVE, Me.TOG_FEM_MESH, Me.TOG_FEM_ShE, Me.TOG_FEM_SHEAR, Me.TOG_FEM_DX, Me.TOG_FEM_DZ, Me.TOG_FEM_Uexcess, Me.TOG_FE_DEFORMED_MESH, Me.TOG_FE_YIELD_POINTS, Me.DRP_FEM_Arrows, Me.DRP_FEM_q, Me.DRP_FEM_sprin, Me.DRP_FE_SHOW, Me.DRP_FE_SEC, Me.TOG_UTL_CONTOURS_NO})
         Me.Ribbon_Dynamic_PostProcess.Controls.AddRange(New System.Windows.Forms.Control() {Me.CBX_dynamicTimestepView, Me.BTN_dynamicShowAnalysis, Me.BTN_FEM_THoptions})
         Me.Group_UserGraphs.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_UserGraphs})
-        Me.RibbonGroup46.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_Print_Screen, Me.SPLT_Reports, Me.BTN_DXF})
-        Me.RibbonGroup34W.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_REP_Print_Current, Me.BTN_REP_Print_AllDS, Me.BTN_REP_Print_DSreportALL, Me.BTN_REP_Print_DSreport, Me.BTN_REP_Print_QuickSummary, Me.BTN_REP_FullOptions})
         Me.RibbonGroup61.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnGRID, Me.btnAxesOnOff, Me.btnSNAP, Me.btnSnapOption})
         Me.RibbonGroup62.Controls.AddRange(New System.Windows.Forms.Control() {Me.ToolBarButton45N, Me.ToolBarButton46N, Me.ToolBarButton47N, Me.ToolBarButton48N})
         Me.RibbonGroup63.Controls.AddRange(New System.Windows.Forms.Control() {Me.ToolBarButton45NN, Me.ToolBarButton46NN, Me.ToolBarButton47NN, Me.TLB_ShowAssumptions, Me.TLB_ShowKaKp, Me.RBTN_Show_CF, Me.RBTN_Show_Dim, Me.RBTN_Show_Assumptions, Me.RBTN_ShowXY})
         Me.RibbonGroup64.Controls.AddRange(New System.Windows.Forms.Control() {Me.TLSTR_TopView, Me.TLSTR_2Dplan, Me.TLSTR_3D, Me.RBTN_ZoomIn, Me.RBTN_ZoomOut, Me.RBTN_ZoomAll, Me.TOG_Zoom1to1})
         Me.RibbonGroup65.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label19, Me.CBX_DrawItemToGraphics, Me.btnAxesOn2, Me.RBTN_Snap})
-        Me.RibbonGroup66.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_CostOptions, Me.CHK_Cost_Calc, Me.LabelCalculateCosts, Me.ButtonGroup7, Me.BTN_EstimateCost})
-        Me.RibbonGroup58.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_Schedule_Use, Me.LabelEstimateProjSch, Me.ButtonGroup8, Me.RBTN_Crews, Me.RBTN_StageTimes, Me.RBTN_Expenses, Me.BTN_Duration})
+        Me.RibbonGroup46.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_Print_Screen, Me.SPLT_Reports, Me.BTN_DXF})
+        Me.RibbonGroup34W.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_REP_Print_Current, Me.BTN_REP_Print_AllDS, Me.BTN_REP_Print_DSreportALL, Me.BTN_REP_Print_DSreport, Me.BTN_REP_Print_QuickSummary, Me.BTN_REP_FullOptions})
+        Me.RibbonGroup66.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_CostOptions, Me.CHK_Cost_Calc, Me.BTN_EstimateCost})
+        Me.RibbonGroup58.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_Schedule_Use, Me.RBTN_Crews, Me.RBTN_StageTimes, Me.RBTN_Expenses, Me.BTN_Duration})
         Me.RibbonGroupPanel46.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_Results_Cost, Me.RBTN_Results_Time, Me.RBTN_Results_Tables})
         Me.RibbonGroup17.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_DES_Support})
         Me.RibbonGroup18.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_Redesign_Options, Me.BTN_WedgeOptions, Me.TOG_OptimizeWedge})
         Me.Group_GEO_OPT.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_AutoDes_GEO_TB, Me.TOG_AutoDesignWall})
         Me.RibbonGroup19.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_OptimizeOptions, Me.CHK_Optimize_Supports, Me.CHK_Optimize_Wall, Me.BTN_OPT_SUPPORT_LOCATIONS, Me.BTN_OptimizeAll})
         Me.RibbonGroup56.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_KaC1, Me.TOG_KpC1, Me.Separator37, Me.TOG_KaC2, Me.TOG_KpC2})
-        Me.RibbonGroup48.Controls.AddRange(New System.Windows.Forms.Control() {Me.ButtonGroup10, Me.CHK_Slope_Use, Me.LabelPerformGlobalStability, Me.RBTN_Slope_Options, Me.Separator42, Me.BTN_SLP_ANALYSIS_OPT, Me.BTN_SlopeSurfaceType})
+        Me.RibbonGroup48.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_Slope_Use, Me.RBTN_Slope_Options, Me.Separator42, Me.BTN_SLP_ANALYSIS_OPT, Me.BTN_SlopeSurfaceType})
         Me.Ribbon_SLP_Draw.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_SLP_CENTER_OPT, Me.BTN_SLP_RAD_OPT, Me.TOG_SLOPE_Rsingle, Me.TOG_SLOPE_RADIUS_2P, Me.TOG_SLOPE_RECT, Me.TOG_Slope_PickCenter, Me.BTN_SLP_SUR_BLOCK, Me.TOG_SlopeDrawBlockPTS, Me.TOG_DrawUserSlope})
         Me.RGROUP_DRAW_AUTO2.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_SLP_USERAUTOSTART, Me.TOG_SLP_DRAW_USERAUTOSTART})
-        Me.RibbonGroup20.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_CustomLayers, Me.DRP_SlopeOther, Me.TOG_SLOPE_CHAR_0, Me.TOG_SLOPE_CHAR_1, Me.TOG_SLOPE_CHAR_2, Me.TOG_SLOPE_CHAR_3, Me.TOG_SLOPE_CHAR_4, Me.TOG_SLOPE_CHAR_5})
-        Me.Ribbon_SlopeCode.Controls.AddRange(New System.Windows.Forms.Control() {Me.Panel11, Me.LAB_SlopeCode, Me.ButtonGroup12, Me.CHK_UseSlopeCode, Me.Label12, Me.Separator7, Me.BTN_SelectSlopeCode})
+        Me.RibbonGroup20.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_CustomLayers, Me.DRP_SlopeOther})
+        Me.Ribbon_SlopeCode.Controls.AddRange(New System.Windows.Forms.Control() {Me.LAB_SlopeCode, Me.CHK_UseSlopeCode, Me.Label12, Me.Separator7, Me.BTN_SelectSlopeCode})
         Me.RibbonGroup21.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_TableSoilNails, Me.Separator47, Me.BTN_RepositionNails, Me.btnAddNail, Me.btnAddNailGroup, Me.Separator48, Me.BTN_NailsActivate, Me.BTN_NailsDeactivate, Me.Separator49, Me.BTN_NailsErase})
-        Me.RibbonGroup22.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_ImportDXF, Me.BTN_CPT})
         Me.Ribbon_SlopeCalculate.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_SlopeCalculate, Me.Separator52, Me.DROP_CF_Table, Me.NUM_ResultAxesZ})
-        Me.Ribbon_Scracth.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_OpenScratch})
         Me.RibbonGroup24.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLT_Trench, Me.BTN_AnalyzeTrench})
         Me.RibbonGroup25.Controls.AddRange(New System.Windows.Forms.Control() {Me.SplitButton1, Me.TOG_Draw_SoilReinforcement, Me.TOG_DrawSoilReinforcementGroup, Me.btnDrawSoilNailFace, Me.TogDrawSoilReinfOnWall, Me.TOG_TreatWallAsLagging, Me.BTN_DriveMSE})
         Me.RibbonGroupMSE.Controls.AddRange(New System.Windows.Forms.Control() {Me.Tog_AddMSE, Me.SPLT_MSE_Options})
@@ -2257,12 +2253,12 @@ Partial Class DeepMainElegant
         Me.RibbonGroup12.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_runSensitivity, Me.CBX_Sens_Variable})
         Me.RGB_SiteMaster.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_Open_SiteMaster, Me.BTN_INCL_Add, Me.SPLT_TOPO, Me.SPLT_SurfaceElevations, Me.DRP_TOPO_DS_VIEW, Me.SPLT_BuildingDamageCost, Me.DRP_DAMAGE_COST_CONTOURS})
         Me.RibbonGroup_INCL_Results.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_ShowDisplacements, Me.DRP_INCL_CONTOURS, Me.SPLT_SENSOR_RESULTS, Me.TOG_INCL_DISP_NONE, Me.TOG_INCL_DISP_POLAR, Me.TOG_INCL_DISP_TOP_VIEW, Me.SPLT_CONNECT_SENSOR, Me.TOG_UPDATE_SENSOR_CALC, Me.TOG_SENS_STRESSCHECK_MAX, Me.TOG_SENS_STRESSCHECK_GEO, Me.TOG_SENS_STRESSCHECK_STR, Me.BTN_ViewSensorsToBuildings, Me.BTN_AddSensorToExtStructreConnect})
-        Me.RibbonGroupTimeline.Controls.AddRange(New System.Windows.Forms.Control() {Me.Slide_Date, Me.BTN_AutoPlay, Me.CHK_UseTimeLine, Me.CBX_DisplacementType, Me.Panel27, Me.CBX_TimeInterval, Me.Panel28, Me.TXT_Wait, Me.PAN_TIMELINE, Me.Panel26, Me.LAB_DateStart2, Me.LAB_SelectedDate, Me.LAB_EndDate, Me.Label11BB, Me.SPLT_TimeLine})
+        Me.RibbonGroupTimeline.Controls.AddRange(New System.Windows.Forms.Control() {Me.Slide_Date, Me.BTN_AutoPlay, Me.CHK_UseTimeLine, Me.CBX_DisplacementType, Me.CBX_TimeInterval, Me.TXT_Wait, Me.LAB_DateStart2, Me.LAB_SelectedDate, Me.LAB_EndDate, Me.Label11BB, Me.SPLT_TimeLine})
         Me.RibbonGroupMAP.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLT_MAP, Me.SPLT_BUILDINGS, Me.SPLT_Images, Me.SPLT_3D_WIZ, Me.BTN_ImportBuildingsFromDxf})
         Me.RibbonGroupSUR.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_ImportSoils, Me.BTN_ExportSoilsBorings, Me.BTN_ImportUtilitiesShapeFile, Me.BTN_ImportSubwayLinesShapeFiles})
-        Me.RibbonGroup113DSUP.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_ADD_3DSTRUT, Me.TOG_ADD_3DANCHOR, Me.DRP_3D_DRAW, Me.DRP_Opt3D, Me.LAB_SUP_LEV, Me.CBX_SupportLevels, Me.Panel22, Me.BTN_OPTIMIZE_3DFRAME2})
+        Me.RibbonGroup113DSUP.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_ADD_3DSTRUT, Me.TOG_ADD_3DANCHOR, Me.DRP_3D_DRAW, Me.DRP_Opt3D, Me.LAB_SUP_LEV, Me.CBX_SupportLevels, Me.BTN_OPTIMIZE_3DFRAME2})
         Me.RibbonGroup11.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_3D_SPLIT, Me.BTN_3D_Refresh, Me.TOG_3D_SECTIONS, Me.BTN_ResetSurface3D_Anchors, Me.BTN_GEN_CONNECTIONS_3D, Me.BTN_DELETE_ALL_CONNECTIONS, Me.BTN_GenerateEndPlatesStruts, Me.BTN_ViewInHoloDeepEX, Me.BTN_GetHoloDeepEX, Me.TOG_BlackWhite3D, Me.BTN_3DExplode})
-        Me.RibbonGroup3DGEN.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_Calculate3D_Frames, Me.BTN_Refresh3Dsupports, Me.SPLT_CALC_3D, Me.TOG_SHOW_3DCOST, Me.Panel23_3D, Me.Panel12, Me.MNU_Gen3D})
+        Me.RibbonGroup3DGEN.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_Calculate3D_Frames, Me.BTN_Refresh3Dsupports, Me.SPLT_CALC_3D, Me.TOG_SHOW_3DCOST, Me.MNU_Gen3D})
         Me.RibbonGroup32.Controls.AddRange(New System.Windows.Forms.Control() {Me.SplitButton2, Me.BTN_TUNNEL_SETTL_3D_OPTS, Me.BTN_TunnelCostOpts, Me.SPLT_UTIL_DAMAGE_CLASS, Me.SPLT_UTL_DAMAGE_COST, Me.SPLT_TRANSPORTATION, Me.SPLT_PointsOfInterest, Me.SPLT_TRANSPORT_RESULTS, Me.DRP_SETTLVIEW_OPT})
         Me.RibbonGroup33STC.Controls.AddRange(New System.Windows.Forms.Control() {Me.DRP_DRAW_STONE_COL, Me.SPLT_BIM})
         Me.RGB_TunnelsFS.Controls.AddRange(New System.Windows.Forms.Control() {Me.TXT_TBM_ConcretePHI, Me.TXT_FS_Panel_hanging, Me.TXT_FS_GasketTunnel, Me.SPLT_SUBWAY_OPTIMIZER, Me.DRP_Tunnel2D, Me.SPLT_TUNNEL_ANALYSIS_OPTS, Me.BTN_TUNNEL_SECTIONS, Me.TOG_DRAW_TUNNEL, Me.TOG_DRAW_TUNNEL_3D})
@@ -2275,8 +2271,11 @@ Partial Class DeepMainElegant
         Me.RibbonGroup34UNDO.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_UNDO_DISABLE, Me.BTN_REFRESH_FEM3D, Me.DRP_3D_SURCHARGE, Me.DRP_Anchor3D_QUICK, Me.DRP_DRAW_3D_ELEMENTS, Me.TOG_FEMadjustWalers, Me.TOG_SELECT_SLAB3D_TIEDOWNS, Me.BTN_ADD_TIEDOWNS_SLAB3D, Me.BTN_ADD_PILES_GROUP_SLAB3D, Me.BTN_3D_WIZ_CATERPILLAR_SOE2})
         Me.RibbonGroup34_AI_OPTS.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLIT_AI_EXC, Me.TOG_RES_AI_SHOW_DX_PREDICT, Me.TOG_GEN_AI_AllDesignSections, Me.TOG_GEN_AI_CalculateDS})
         Me.RibbonGroup31.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLT_AI_CHAT, Me.SPLT_CALIBRATION_AI})
+        Me.RibbonGroup13.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnSettings, Me.RBTN_Activate, Me.listLanguages, Me.TOG_EnableMultiThread, Me.TOG_Speech, Me.PAN_SPEECH, Me.BTN_MODS, Me.BTN_StartSettings})
+        Me.RibbonGroup7.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label18, Me.Button1})
+        Me.RibbonGroup23.Controls.AddRange(New System.Windows.Forms.Control() {Me.DropSave, Me.DropOpen})
         Me.RibbonGroup15.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_OpenExamplesClassic, Me.BTN_OpenExamplesNL, Me.BTN_OpenTheoryMan, Me.BTN_OpenDocsWeb, Me.BTN_WhatIsNew, Me.BTN_CheckUpdates, Me.BTN_Workshops, Me.BTN_VisitGeologismiki, Me.BTN_VisitPellavia, Me.BTN_OpenHelpManual, Me.BTN_Tutorials})
-        Me.RibbonGroup14.Controls.AddRange(New System.Windows.Forms.Control() {Me.Button2, Me.Button3, Me.CHK_IgnoreComments, Me.LAB_CommentsParatie, Me.ButtonGroup11})
+        Me.RibbonGroup14.Controls.AddRange(New System.Windows.Forms.Control() {Me.Button2, Me.Button3, Me.CHK_IgnoreComments, Me.LAB_CommentsParatie})
         Me.GRB_BatchOptions.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_PerformBatchTesting, Me.BTN_CompareBatchFiles, Me.btn_save_xml, Me.btnTestXMLopen, Me.BTN_PerformBatchTestingWithSave, Me.BTN_BatchForm})
         Me._PanelMain.Controls.AddRange(New System.Windows.Forms.Control() {Me.SplitContainerMain})
         Me.SplitContainerMain.Panel1.Controls.AddRange(New System.Windows.Forms.Control() {Me.TREE_ALL, Me.ToolStrip1})
@@ -2318,7 +2317,7 @@ Partial Class DeepMainElegant
         Me.PopupMenu27.Items.AddRange(New System.Windows.Forms.Control() {Me.MNU_DIS_PRESS_Lines, Me.MNU_DIS_PRESS_LinesArrows, Me.MNU_DIS_PRESS_Fill_Arrows, Me.MNU_DIS_PRESS_Fill})
         Me.PopupMenu28.Items.AddRange(New System.Windows.Forms.Control() {Me.MNU_DIS_LeftRight, Me.MNU_DIS_Left, Me.MNU_DIS_Right, Me.MNU_DIS_Over, Me.MNU_DIS_M_Lines, Me.MNU_DIS_M_Shade})
         Me.PopupMenu37.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_customLayers, Me.BTN_ResetCustomLayers, Me.TOG_DrawCustomLayerLine, Me.RBTN_SlopeShowALL})
-        Me.PopupMenu38.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_SlopeArrows, Me.TOG_SlopeShowNormal, Me.TOG_SlopeShowWater, Me.TOG_SlopeShowShear, Me.TOG_SlopeShowSelected, Me.TOG_SlopeShowSliceVals, Me.TOG_SlopeShowInterslice, Me.TOG_SlopeShowCoord})
+        Me.PopupMenu38.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_SlopeArrows, Me.TOG_SlopeShowNormal, Me.TOG_SlopeShowWater, Me.TOG_SlopeShowShear, Me.TOG_SlopeShowSelected, Me.TOG_SlopeShowSliceVals, Me.TOG_SlopeShowInterslice, Me.TOG_SlopeShowCoord, Me.TOG_SLOPE_CHAR_0, Me.TOG_SLOPE_CHAR_1, Me.TOG_SLOPE_CHAR_2, Me.TOG_SLOPE_CHAR_3, Me.TOG_SLOPE_CHAR_4, Me.TOG_SLOPE_CHAR_5})
         Me.PopupMenu33.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_SLP_ANAL_MP, Me.TOG_SLP_ANAL_SPENCER, Me.TOG_StoreIntermediateSurfaces, Me.Separator41, Me.TOG_SLP_ANAL_ORDINARY, Me.TOG_SLP_ANAL_BISHOP})
         Me.PopupMenu34.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_SLP_CENTER_RECT})
         Me.PopupMenu35.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_SLP_SUR_CIRCULAR, Me.BTN_SLP_SUR_CIRC_ACTW, Me.BTN_SLP_SUR_CIRC_PASW, Me.BTN_SLP_SUR_CIRC_ACTPASW, Me.Button6, Me.BTN_SLP_SUR_USER, Me.BTN_SLP_CENTER_PT, Me.Separator44, Me.BTN_SLP_CENTER_RECT_REL, Me.BTN_SLP_CENTER_PT_REL, Me.BTN_SLP_CENTER_PT_LOW_SUPPORT, Me.BTN_SLP_CENTER_PT_LOW_SUPPORT_R})
@@ -2502,13 +2501,13 @@ Partial Class DeepMainElegant
         Me.SPLT_UTIL_DAMAGE_CLASS.Popup = Me.PopupMenu96
         Me.SPLT_TRANSPORTATION.Popup = Me.PopupMenu97
         Me.SPLT_PointsOfInterest.Popup = Me.PopupMenu98
+        Me.SPLT_TRANSPORT_RESULTS.Popup = Me.PopupMenu99
         Me.LST_Sections.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.ColumnHeader1, Me.ColumnHeader2, Me.ColumnHeader3, Me.ColumnHeader4})
         Me._PanelMain.BringToFront()
         Me.Ribbon1.ApplicationMenu = Me.ApplicationMenu1
     End Sub
 
     Private Sub InitializeComponentPart8()
-        Me.SPLT_TRANSPORT_RESULTS.Popup = Me.PopupMenu99
         Me.DRP_SETTLVIEW_OPT.Popup = Me.PopupMenu100
         Me.BTN_FEM_Seismic_Mode.Popup = Me.PopupMenu101
         Me.GRP_GRAV_ROT_FS.Popup = Me.PopupMenu102
@@ -2587,7 +2586,6 @@ Partial Class DeepMainElegant
         Me.SPLT_RES_FEM3D_SOIL.Popup = Me.PopupMenu113
         Me.SPLT_RES_FEM3D_SUPPORTS.Popup = Me.PopupMenu114
         Me.SPLT_RES_FEM3D_WALLS.Popup = Me.PopupMenu118
-        Me.SplitButton3.Popup = Me.PopupMenu62
     End Sub
 
 End Class
