@@ -40,7 +40,7 @@ Namespace DEEPEX2014
                 ' selection created.
                 If nAFTER > nBEFORE Then
                     Dim newf As New FormMainNew(nAFTER)
-                    Dim NewDesignSectionTab As New TabPage(Project3D.DesignSections(nAFTER).Name)
+                    Dim NewDesignSectionTab As New Elegant.Ui.TabPage(Project3D.DesignSections(nAFTER).Name)
                     NewDesignSectionTab.Controls.Add(newf)
                     newf.Dock = DockStyle.Fill
                     TabControlDesignSection.TabPages.Add(NewDesignSectionTab)
@@ -255,7 +255,7 @@ Namespace DEEPEX2014
         Private Sub newDesignSectionView()
             Try
                 Dim newf As New FormMainNew(nDesignSection)
-                Dim NewDesignSectionTab As New TabPage(Project3D.DesignSections(nDesignSection).Name)
+                Dim NewDesignSectionTab As New Elegant.Ui.TabPage(Project3D.DesignSections(nDesignSection).Name)
                 NewDesignSectionTab.Controls.Add(newf)
                 TabControlDesignSection.TabPages.Add(NewDesignSectionTab)
                 TabControlDesignSection.SelectTab(NewDesignSectionTab)
@@ -273,7 +273,7 @@ Namespace DEEPEX2014
         Private Sub newDesignSectionView(nDES As Integer)
             Try
                 Dim newf As New FormMainNew(nDES)
-                Dim NewDesignSectionTab As New TabPage(Project3D.DesignSections(nDES).Name)
+                Dim NewDesignSectionTab As New Elegant.Ui.TabPage(Project3D.DesignSections(nDES).Name)
                 NewDesignSectionTab.Controls.Add(newf)
                 TabControlDesignSection.TabPages.Add(NewDesignSectionTab)
                 TabControlDesignSection.SelectTab(NewDesignSectionTab)
@@ -345,7 +345,7 @@ Namespace DEEPEX2014
                 NLast = Project3D.DesignSections.GetUpperBound(0)
                 If NLast > Nfirst Then
                     Dim newf As New FormMainNew(NLast)
-                    Dim NewDesignSectionTab As New TabPage(Project3D.DesignSections(NLast).Name)
+                    Dim NewDesignSectionTab As New Elegant.Ui.TabPage(Project3D.DesignSections(NLast).Name)
                     NewDesignSectionTab.Controls.Add(newf)
                     newf.Dock = DockStyle.Fill
                     TabControlDesignSection.TabPages.Add(NewDesignSectionTab)

@@ -427,7 +427,7 @@ Partial Public Class DeepMainElegant
                 ' A new tab is always made for design section 0 and registered in tabFormHash.
                 ' Errors are shown rather than swallowed.
                 Dim ds = New FormMainNew(nDesignSection)
-                Dim TabPageS3 As New TabPage(Project3D.DesignSections(nDesignSection).Name)
+                Dim TabPageS3 As New Elegant.Ui.TabPage(Project3D.DesignSections(nDesignSection).Name)
                 TabPageS3.Controls.Add(ds)
                 ds.Dock = DockStyle.Fill
 

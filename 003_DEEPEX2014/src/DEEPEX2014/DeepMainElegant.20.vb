@@ -68,7 +68,7 @@ Partial Public Class DeepMainElegant
                 ' caption when a section is renamed.
                 If Project3D.DesignSections(nDesignSection).Name = "" Then Project3D.DesignSections(nDesignSection).Name = "Design section 0"
                 Dim myAppHolder As New FormMainNew(nDesignSection)
-                Dim myTabPage As New TabPage(Project3D.DesignSections(nDesignSection).Name)
+                Dim myTabPage As New Elegant.Ui.TabPage(Project3D.DesignSections(nDesignSection).Name)
                 myTabPage.Controls.Add(myAppHolder)
                 ' The form is added to the page before docking so that Fill sizes it to the page.
                 myAppHolder.Dock = DockStyle.Fill

@@ -170,7 +170,7 @@ Partial Public Class DeepMainElegant
         Try
             If Project3D.DesignSections.Length > 0 Then
                 Dim dsForm As New FormMainNew(Project3D.DesignSections.GetLowerBound(0))
-                Dim newTab As New System.Windows.Forms.TabPage(Project3D.DesignSections(Project3D.DesignSections.GetLowerBound(0)).Name)
+                Dim newTab As New Elegant.Ui.TabPage(Project3D.DesignSections(Project3D.DesignSections.GetLowerBound(0)).Name)
 
                 newTab.Controls.Add(dsForm)
                 TabControlDesignSection.TabPages.Add(newTab)

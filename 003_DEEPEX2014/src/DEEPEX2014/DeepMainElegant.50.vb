@@ -258,7 +258,7 @@ Partial Public Class DeepMainElegant
         Dim DeepTrenchResults = New FRM_TrenchResultsUser
         Dim ds_tabnew As TabPage
         Try
-            ds_tabnew = New TabPage("Trench stability analysis")
+            ds_tabnew = New Elegant.Ui.TabPage("Trench stability analysis")
             ds_tabnew.Controls.Add(DeepTrenchResults)
             TabControlDesignSection.TabPages.Add(ds_tabnew)
             TabControlDesignSection.SelectTab(ds_tabnew)
@@ -278,7 +278,7 @@ Partial Public Class DeepMainElegant
         Dim DeepTrenchTableResults = New FRM_TrenchTableResults()
         Dim ds_tabnew As TabPage
         Try
-            ds_tabnew = New TabPage("Trench stability table results")
+            ds_tabnew = New Elegant.Ui.TabPage("Trench stability table results")
             ds_tabnew.Controls.Add(DeepTrenchTableResults)
             TabControlDesignSection.TabPages.Add(ds_tabnew)
             TabControlDesignSection.SelectTab(ds_tabnew)

@@ -143,7 +143,7 @@ Partial Public Class DeepMainElegant
         Try
 
             Dim myFrmBatch As New FRM_BatchTestUserWindow
-            Dim myTab As New TabPage("Batch testing dialog")
+            Dim myTab As New Elegant.Ui.TabPage("Batch testing dialog")
             myTab.Controls.Add(myFrmBatch)
 
             Me.TabControlDesignSection.TabPages.Add(myTab)
@@ -354,7 +354,7 @@ L0:
                 nDesignSection = 0
                 If Project3D.DesignSections(nDesignSection).Name = "" Then Project3D.DesignSections(nDesignSection).Name = "Design section 0"
                 Dim myFormMain As New FormMainNew(nDesignSection)
-                Dim myTab As New TabPage(Project3D.DesignSections(nDesignSection).Name)
+                Dim myTab As New Elegant.Ui.TabPage(Project3D.DesignSections(nDesignSection).Name)
                 myTab.Controls.Add(myFormMain)
                 myFormMain.Dock = DockStyle.Fill
 

@@ -234,7 +234,7 @@ Partial Public Class DeepMainElegant
 
         Try
             Dim frmnew = New FRM_BatchTestUserWindow
-            Dim tabnew = New TabPage("Batch testing dialog")
+            Dim tabnew = New Elegant.Ui.TabPage("Batch testing dialog")
             tabnew.Controls.Add(frmnew)
             ' Every click adds another tab; earlier ones are not removed.
             TabControlDesignSection.TabPages.Add(tabnew)

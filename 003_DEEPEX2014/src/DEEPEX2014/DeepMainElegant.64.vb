@@ -378,7 +378,7 @@ Partial Public Class DeepMainElegant
             Next
 
             Dim loTopoView As New UCONTROL_TopoReport(MySite)
-            Dim grtabTopo As New System.Windows.Forms.TabPage(gpname_Topo)
+            Dim grtabTopo As New Elegant.Ui.TabPage(gpname_Topo)
             grtabTopo.Name = gpname_Topo
             grtabTopo.Controls.Add(loTopoView)
             Me.TabControlDesignSection.TabPages.Add(grtabTopo)

@@ -272,7 +272,7 @@ Partial Public Class DeepMainElegant
             Tunnels = WizardDeepEX3D.GenerateTunnelInstancesForViewingAtCrossSection(SegList(0), Project3D, TagIndices, True)
             CrossCtrl = New FRM_CrossSectionControl(Project3D.GeoSections(Indx), Indx, Nothing, Nothing, Tunnels, ExtrudedItems, SegList)
         End If
-        NewTab = New System.Windows.Forms.TabPage(TabName)
+        NewTab = New Elegant.Ui.TabPage(TabName)
         ' RemoveCrossSectionTab finds the tab only by this exact tag text, so both must stay
         ' identical.
         NewTab.Tag = "SECTION_INDEX_" & Indx
@@ -369,7 +369,7 @@ Partial Public Class DeepMainElegant
             ' The control gets the line index, not SecIndex, as its index argument.
             CrossCtrl = New FRM_CrossSectionControl(Project3D.GeoSections(SecIndex), Indx, VerticalItems, L(Indx), Tunnels, ExtrudedItems, Nothing)
             TabName = "Section: " & L(Indx).Name
-            NewTab = New System.Windows.Forms.TabPage(TabName)
+            NewTab = New Elegant.Ui.TabPage(TabName)
             ' RemoveSubwayLineCrossSectionTab finds the tab only by this exact tag text. Utility
             ' lines use the same prefix, so their index shares this tag space.
             NewTab.Tag = "SUBWAYLINE_INDEX_" & Indx

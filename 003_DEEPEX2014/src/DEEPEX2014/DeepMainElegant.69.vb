@@ -126,7 +126,7 @@ Partial Public Class DeepMainElegant
             Dim proj_origin = Project3D.GetProjectCentroid(False, -1)
             ' The 3D view is centred on the project centroid.
             Dim frmfem As New FRM_3DFEM(proj_origin.X, proj_origin.Y, proj_origin.Z)
-            Dim tab As New TabPage("3D FEM view")
+            Dim tab As New Elegant.Ui.TabPage("3D FEM view")
             tab.Controls.Add(frmfem)
             TabControlDesignSection.TabPages.Add(tab)
             TabControlDesignSection.SelectTab(tab)

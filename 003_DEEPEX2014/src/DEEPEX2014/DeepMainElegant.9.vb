@@ -356,7 +356,7 @@ Partial Public Class DeepMainElegant
             newEleTab = New FormMainNew(nDesignSection)
 
             Try
-                Dim newTab As New TabPage(DS(nDesignSection).Name)
+                Dim newTab As New Elegant.Ui.TabPage(DS(nDesignSection).Name)
                 newTab.Controls.Add(newEleTab)
                 newEleTab.Dock = DockStyle.Fill
 
@@ -442,7 +442,7 @@ Partial Public Class DeepMainElegant
             newEleTab = New FormMainNew(nDesignSection)
 
 
-            Dim newTab As New TabPage(Project3D.DesignSections(nDesignSection).Name)
+            Dim newTab As New Elegant.Ui.TabPage(Project3D.DesignSections(nDesignSection).Name)
             newTab.Controls.Add(newEleTab)
             TabControlDesignSection.TabPages.Add(newTab)
             TabControlDesignSection.SelectTab(newTab)

@@ -438,7 +438,7 @@ Partial Public Class DeepMainElegant
             Next
 
             Dim MyForm As New FRM_DrawPlanNew(ModMain.nDesignSection, False)
-            Dim tab1 As New TabPage("Top view")
+            Dim tab1 As New Elegant.Ui.TabPage("Top view")
             tab1.Controls.Add(MyForm)
             TabControlDesignSection.TabPages.Add(tab1)
             TabControlDesignSection.SelectTab(tab1)
@@ -476,7 +476,7 @@ Partial Public Class DeepMainElegant
         End Try
 
         Try
-            Dim tab1 As New TabPage("Project Plan")
+            Dim tab1 As New Elegant.Ui.TabPage("Project Plan")
             tab1.Controls.Add(MyForm)
             TabControlDesignSection.TabPages.Add(tab1)
             TabControlDesignSection.SelectTab(tab1)
