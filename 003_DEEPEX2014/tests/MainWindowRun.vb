@@ -57,7 +57,7 @@ Module MainWindowRun
                           All.OfType(Of ButtonBase)().Count(), Tree.Created And Tree.Visible,
                           CType(Tree, TreeView).GetNodeCount(True), Drawing.Created And Drawing.Visible)
         ' each tab the ribbon offers, as a user opens it: its groups and the buttons of those that
-        ' show, and how many of those buttons lie outside the page (cut off at the window's size)
+        ' show, and how many of those buttons (and its own tab) lie outside the window at its size
         For Each Page As TabPage In Ribbon.TabPages
             Ribbon.SelectedTab = Page
             Page.PerformLayout()
@@ -70,8 +70,9 @@ Module MainWindowRun
             ' the page as wide as it is at the window's own size (1280 wide), which a smaller screen clips
             Dim Area = Page.ClientRectangle
             Area.Width += WindowWidth - W.Width
+            Dim Header = Ribbon.GetTabRect(Ribbon.TabPages.IndexOf(Page))
             Console.WriteLine("RIBBONTAB {0}|groups={1}|buttons={2}|cut={3}|captions={4}|width={5}/{6}", Page.Text, Groups.Count, Buttons.Count,
-                              Buttons.Where(Function(r) Not Area.Contains(r)).Count(),
+                              Buttons.Where(Function(r) Not Area.Contains(r)).Count() + If(Header.Right > Ribbon.Width + WindowWidth - W.Width, 1, 0),
                               String.Join(",", Groups.Select(Function(g) g.Text & ":" & g.Width)),
                               Groups.Select(Function(g) g.Right).DefaultIfEmpty(0).Max(), Area.Width)
         Next

@@ -22,7 +22,6 @@ namespace Elegant.Ui
             base.OnLayout(e);
             int want = Height - DisplayRectangle.Height + PageHeight;
             if (IsHandleCreated && DisplayRectangle.Height > 0 && want != Height) Height = want;
-            PlaceAppButton();
         }
         protected override void OnControlAdded(WF.ControlEventArgs e)
         {
@@ -42,17 +41,20 @@ namespace Elegant.Ui
         public WF.TabPage CurrentTabPage { get => SelectedTab; set => SelectedTab = value; }
         public ApplicationMenu ApplicationMenu { get => appMenu; set { appMenu = value; PlaceAppButton(); } }
         protected override void OnParentChanged(EventArgs e) { base.OnParentChanged(e); PlaceAppButton(); }
+        WF.Panel appBar;
+        /// <summary>The application button ("File") stands on a bar of its own above the tabs, where no tab lies under it.</summary>
         void PlaceAppButton()
         {
             if (appMenu == null || Parent == null) return;
             if (appButton == null)
             {
-                appButton = new WF.Button { Text = "File", Size = new Size(48, 20), Anchor = WF.AnchorStyles.Top | WF.AnchorStyles.Right, TabStop = false };
+                appButton = new WF.Button { Text = "File", AutoSize = true, MinimumSize = new Size(48, 0), Location = new Point(2, 1), TabStop = false };
                 appButton.Click += (s, e) => appMenu?.Show(appButton);
+                appBar = new WF.Panel { Dock = WF.DockStyle.Top, Height = appButton.PreferredSize.Height + 2 };
+                appBar.Controls.Add(appButton);
             }
-            if (appButton.Parent != Parent) Parent.Controls.Add(appButton);
-            appButton.Location = new Point(Right - appButton.Width - 2, Top);
-            appButton.BringToFront();
+            // docked before the ribbon (further back), so that it lies above it
+            if (appBar.Parent != Parent) { Parent.Controls.Add(appBar); Parent.Controls.SetChildIndex(appBar, Parent.Controls.GetChildIndex(this) + 1); }
         }
     }
 
@@ -64,21 +66,44 @@ namespace Elegant.Ui
         public new bool Visible { get => shown; set { if (shown == value) return; shown = value; Owner?.ShowPage(this, value); } }
         public string Id { get; set; }
         public string KeyTip { get; set; }
-        /// <summary>Lines the visible groups up from left to right, in the order they were added.</summary>
+        /// <summary>Lines the visible groups up from left to right, in the order they were added. Where they
+        /// are wider than the page, groups from the right are collapsed into a button that opens them, as
+        /// the library does when its window is narrow.</summary>
         protected override void OnLayout(WF.LayoutEventArgs e)
         {
             base.OnLayout(e);
-            int x = 2;
-            for (int i = 0; i < Controls.Count; i++)
-            {
-                var c = Controls[i];
-                if (!c.Visible || !(c is RibbonGroup || c is Separator || c is ButtonGroup)) continue;
-                c.Location = new Point(x, 2);
+            var items = new System.Collections.Generic.List<WF.Control>();
+            foreach (var c in order)
+                if (c.Parent == this && c.Visible && (c is RibbonGroup || c is Separator || c is ButtonGroup)) items.Add(c);
+            foreach (var c in items)
                 if (c.Height != ClientSize.Height - 4 && ClientSize.Height > 10) c.Height = ClientSize.Height - 4;
-                x += c.Width + 2;
+            int total = 2;
+            foreach (var c in items) total += (c is RibbonGroup g ? g.FullWidth() : c.Width) + 2;
+            var fold = new System.Collections.Generic.HashSet<RibbonGroup>();
+            for (int i = items.Count - 1; i >= 0 && total > ClientSize.Width && ClientSize.Width > 0; i--)
+                if (items[i] is RibbonGroup g) { fold.Add(g); total -= g.FullWidth() - g.FoldedWidth(); }
+            int x = 2;
+            foreach (var c in items)
+            {
+                if (c is RibbonGroup g) g.Collapsed = fold.Contains(g);
+                var rg = c as RibbonGroup;
+                if (rg != null && rg.Opened)
+                {
+                    // an opened collapsed group lies over its neighbours, within the page
+                    c.Location = new Point(Math.Max(0, Math.Min(x, ClientSize.Width - c.Width)), 2);
+                    c.BringToFront();
+                    x += rg.FoldedWidth() + 2;
+                }
+                else { c.Location = new Point(x, 2); x += c.Width + 2; }
             }
         }
-        protected override void OnControlAdded(WF.ControlEventArgs e) { base.OnControlAdded(e); e.Control.VisibleChanged += (s, a) => PerformLayout(); }
+        /// <summary>The groups in the order they were added (the order of Controls follows the z-order, which an opened group changes).</summary>
+        readonly System.Collections.Generic.List<WF.Control> order = new System.Collections.Generic.List<WF.Control>();
+        protected override void OnControlAdded(WF.ControlEventArgs e)
+        {
+            base.OnControlAdded(e);
+            if (!order.Contains(e.Control)) { order.Add(e.Control); e.Control.VisibleChanged += (s, a) => PerformLayout(); }
+        }
     }
 
     /// <summary>A captioned group that stacks its controls top-down in columns, as a ribbon group does.</summary>
@@ -93,20 +118,61 @@ namespace Elegant.Ui
         ControlImages large, small;
         public ControlImages LargeImages => large ?? (large = new ControlImages());
         public ControlImages SmallImages => small ?? (small = new ControlImages());
-        protected override void OnLayout(WF.LayoutEventArgs e)
+        WF.Button foldButton;
+        bool collapsed, opened;
+        /// <summary>Collapsed: the group shows only a button with its caption, which opens the group over its neighbours.</summary>
+        internal bool Collapsed
         {
-            base.OnLayout(e);
-            int h = Math.Max(20, Height - CaptionHeight - 4), x = 3, y = 2, colW = 0;
+            get => collapsed;
+            set
+            {
+                if (collapsed == value) return;
+                collapsed = value; opened = false;
+                if (value && foldButton == null)
+                {
+                    foldButton = new WF.Button { Text = Text + " \u25BE", TabStop = false };
+                    foldButton.Click += (s, e) => { opened = !opened; PerformLayout(); Parent?.PerformLayout(); };
+                    Controls.Add(foldButton);
+                    Controls.SetChildIndex(foldButton, 0);
+                }
+                if (foldButton != null) foldButton.Visible = value;
+                PerformLayout();
+            }
+        }
+        internal bool Opened => collapsed && opened;
+        internal int FoldedWidth() => (foldButton?.Width ?? TextRenderer(Text + " \u25BE") + 16) + 6;
+        internal int FullWidth() => Arrange(false, 3);
+        /// <summary>Stacks the controls from x0 in columns; with apply, places them and returns the group's width.</summary>
+        int Arrange(bool apply, int x0)
+        {
+            int h = Math.Max(20, Height - CaptionHeight - 4), x = x0, y = 2, colW = 0;
             for (int i = 0; i < Controls.Count; i++)
             {
                 var c = Controls[i];
-                if (!c.Visible) continue;
+                if (c == foldButton || !c.Visible) continue;
                 if (y > 2 && y + c.Height > h) { x += colW + 3; y = 2; colW = 0; }
-                c.Location = new Point(x, y);
+                if (apply) c.Location = new Point(x, y);
                 y += c.Height + 1;
                 colW = Math.Max(colW, c.Width);
             }
-            int w = Math.Max(x + colW + 3, TextRenderer(Text) + 8);
+            return Math.Max(x + colW + 3, TextRenderer(Text) + 8);
+        }
+        protected override void OnLayout(WF.LayoutEventArgs e)
+        {
+            base.OnLayout(e);
+            int w;
+            if (!collapsed) w = Arrange(true, 3);
+            else
+            {
+                foldButton.Location = new Point(3, 2);
+                if (opened) w = Arrange(true, foldButton.Right + 3);
+                else
+                {
+                    // folded: the group's controls lie outside it, unseen, until it is opened
+                    foreach (WF.Control c in Controls) if (c != foldButton) c.Location = new Point(-10000, 2);
+                    w = FoldedWidth();
+                }
+            }
             if (Width != w) Width = w;
         }
         static int TextRenderer(string s) => string.IsNullOrEmpty(s) ? 0 : WF.TextRenderer.MeasureText(s, WF.Control.DefaultFont).Width;
@@ -119,6 +185,8 @@ namespace Elegant.Ui
             if ((e.Control is WF.TextBoxBase || e.Control is WF.ComboBox || e.Control is WF.UpDownBase) && e.Control.Width > 80) e.Control.Width = 80;
             if (e.Control is WF.ButtonBase b) { b.AutoSize = true; b.MinimumSize = new Size(0, 23); b.MaximumSize = new Size(0, 23); }
             e.Control.VisibleChanged += (s, a) => PerformLayout(); e.Control.SizeChanged += (s, a) => PerformLayout();
+            if (e.Control is WF.ButtonBase && e.Control != foldButton)
+                e.Control.Click += (s, a) => { if (opened) BeginInvoke(new Action(() => { opened = false; PerformLayout(); Parent?.PerformLayout(); })); };
         }
         protected override void OnPaint(WF.PaintEventArgs e)
         {

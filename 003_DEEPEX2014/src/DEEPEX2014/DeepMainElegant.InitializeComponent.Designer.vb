@@ -1,5 +1,7 @@
 ' Generated from the declarations of the designer parts (Friend WithEvents X As T): each control is created,
-' named, captioned from its name and placed in the container declared before it. Handles clauses wire the events.
+' named and captioned from its name. The ribbon's tab pages hold the groups of one job each and each group the
+' buttons, drop-downs and boxes that the code shows, hides or enables with it; a drop-down's items are in its
+' popup menu; tabs and groups are captioned by what they hold. Handles clauses wire the events.
 ' A control whose code writes its caption as Tag & value carries the caption from its name in Tag.
 Namespace DEEPEX2014
 Partial Class DeepMainElegant
