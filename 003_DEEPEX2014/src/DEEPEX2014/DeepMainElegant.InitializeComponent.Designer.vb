@@ -1102,13 +1102,13 @@ Partial Class DeepMainElegant
     Private Sub InitializeComponentPart4()
         Me.BTN_TimberWaleSections = New Elegant.Ui.Button() With {.Name = "BTN_TimberWaleSections", .Text = "TimberWaleSections"}
         Me.Separator124 = New Elegant.Ui.Separator() With {.Name = "Separator124"}
-        Me.TOG_Wall1_General = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Wall1_General", .Text = "Wall1 General"}
-        Me.TOG_Wall1_Temporary = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Wall1_Temporary", .Text = "Wall1 Temporary"}
-        Me.TOG_Wall1_Permanent = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Wall1_Permanent", .Text = "Wall1 Permanent"}
+        Me.TOG_Wall1_General = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Wall1_General", .Text = "Wall1 General", .Tag = CInt(WALL_CONDITION.GENERAL)}
+        Me.TOG_Wall1_Temporary = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Wall1_Temporary", .Text = "Wall1 Temporary", .Tag = CInt(WALL_CONDITION.TEMPORARY)}
+        Me.TOG_Wall1_Permanent = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Wall1_Permanent", .Text = "Wall1 Permanent", .Tag = CInt(WALL_CONDITION.PERMANENT)}
         Me.Separator125 = New Elegant.Ui.Separator() With {.Name = "Separator125"}
-        Me.TOG_Wall2_General = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Wall2_General", .Text = "Wall2 General"}
-        Me.TOG_Wall2_Temporary = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Wall2_Temporary", .Text = "Wall2 Temporary"}
-        Me.TOG_Wall2_Permanent = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Wall2_Permanent", .Text = "Wall2 Permanent"}
+        Me.TOG_Wall2_General = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Wall2_General", .Text = "Wall2 General", .Tag = CInt(WALL_CONDITION.GENERAL)}
+        Me.TOG_Wall2_Temporary = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Wall2_Temporary", .Text = "Wall2 Temporary", .Tag = CInt(WALL_CONDITION.TEMPORARY)}
+        Me.TOG_Wall2_Permanent = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Wall2_Permanent", .Text = "Wall2 Permanent", .Tag = CInt(WALL_CONDITION.PERMANENT)}
         Me.Separator126 = New Elegant.Ui.Separator() With {.Name = "Separator126"}
         Me.BTN_Duration = New Elegant.Ui.Button() With {.Name = "BTN_Duration", .Text = "Duration"}
         Me.TOG_PartialConsolidation = New Elegant.Ui.ToggleButton() With {.Name = "TOG_PartialConsolidation", .Text = "PartialConsolidation"}
