@@ -11,10 +11,11 @@ Public Enum MyBackUpActions
     DeleteAreaSuharge
     DeleteSteelConnection
 End Enum
+' ConnectionItemType codes: 35 a slab, 42 a basement wall
 Public Enum ModelTypes3D
     PinPile
-    Slab3D
-    BasementWall
+    Slab3D = 35
+    BasementWall = 42
 End Enum
 Public Enum ENM_3D_Line_Type
     Utility

@@ -3,7 +3,8 @@ Namespace DEEPEX2014
 Public Enum GeoShape
     arch
 End Enum
+' Support.Type 2, TYPE_RAKER
 Public Enum TypeSupport
-    Raker
+    Raker = 2
 End Enum
 End Namespace

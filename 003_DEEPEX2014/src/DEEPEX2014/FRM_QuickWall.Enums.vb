@@ -13,14 +13,16 @@ Public Enum eSectionType
     MultiRigidBlockRotation
     Steelsection
     Generic_Slab_with_beams
-    STEEL
-    WOOD
-    Beam
-    Slab
+    ' WaleSection.Type: 0 steel beam, 1 concrete section
+    STEEL = 0
+    WOOD = 4
+    Beam = 0
+    Slab = 1
 End Enum
+' Wall.WallType: 6 the user-defined (timber) wall with user beams, 7 the retaining wall
 Public Enum WallType_Enum
-    ENUM_TIMBER
-    RETAINING_WALL
+    ENUM_TIMBER = 6
+    RETAINING_WALL = 7
 End Enum
 Public Enum DSShape
     Covent
