@@ -7,12 +7,13 @@ Public Enum ColumnShape
     HsteelCased
     Circular
 End Enum
+' ConcreteSection.Type: 0 rectangular, 1 T beam, 4 circular (Section_Type_ constants)
 Public Enum SecType
-    Rectangular
-    Channel
-    IBeam
-    T
-    Circular
+    Rectangular = 0
+    Channel = 1
+    IBeam = 2
+    T = 1
+    Circular = 4
 End Enum
 Public Enum eTabs
     Rebars
