@@ -14,9 +14,10 @@ Partial Module MOD_ConcreteCode
     End Class
 End Module
 Partial Module MOD_ConcreteCode
+    ' ConcreteSection.Type: 0 rectangular, 4 circular
     Public Enum SimpleSectionTypes
-        SectionRectangular_Type
-        SectionCircular_Type
+        SectionRectangular_Type = 0
+        SectionCircular_Type = 4
     End Enum
 End Module
 End Namespace

@@ -2,29 +2,32 @@
 Namespace DEEPEX2014
 Partial Module MOD_ConcreteSections
     Partial Class ConcreteSection
+        ' Type holds the Section_Type_ codes: 0 rectangular, 1 T beam, 2 reversed T beam,
+        ' 4 circular, 5 custom, 7 circular hollow, 8 octagon, 9 steel.
         Public Enum typeConcrSection
-            TSectionInverte
-            TSectionDritto
-            StrongestInverte
+            TSectionInverte = 2
+            TSectionDritto = 1
+            StrongestInverte = 2
         End Enum
         Public Enum MaterialType
             meSteel
         End Enum
         Public Enum ConcreteSectionsTypes
-            C_Rectangular_Section
-            C_Generic_T_Beam
-            C_Inverted_T_Beam
-            C_Circular_Section
-            C_HollowCylindrical_Section
-            C_DiaphragmWall
-            C_Octagon_Section
-            C_Mixed_Section
+            C_Rectangular_Section = 0
+            C_Generic_T_Beam = 1
+            C_Inverted_T_Beam = 2
+            C_Circular_Section = 4
+            C_HollowCylindrical_Section = 7
+            C_DiaphragmWall = 5
+            C_Octagon_Section = 8
+            ' the steel section, which may hold concrete (SteelSecHasConc)
+            C_Mixed_Section = 9
         End Enum
         Public Enum SectionTypeList
-            CircleColumn
+            CircleColumn = 4
         End Enum
         Public Enum ConcreteTypes
-            Circular
+            Circular = 4
         End Enum
         Public Enum ConcreteSectionType
             MultipleLines
@@ -46,8 +49,9 @@ Partial Module MOD_ConcreteSections
     Public Enum EnumConcreteSectionTypes
         RECTANGULAR
     End Enum
+    ' ConcreteSection.Type 4, Section_Type_Circular
     Public Enum CrossSectionType
-        CIRCULAR
+        CIRCULAR = 4
     End Enum
 End Module
 Partial Module MOD_ConcreteSections
