@@ -13,11 +13,13 @@ Partial Module MOD_DeepCalculator
         SoilReinfBelowWall
         TiedbackSpring
     End Enum
+    ' Stage.UndrainedAnalysis: 0 drained, 1 every clay undrained, 2 the soils marked undrained,
+    ' 3 undrained with the undrained friction angle
     Public Enum UndrainedAnalysisCode
-        Undrained
-        UndrainedAll
-        Drained
-        Soil
+        Undrained = 3
+        UndrainedAll = 1
+        Drained = 0
+        Soil = 2
     End Enum
     Public Enum CmpTypeID
         Strip_reinf_soil_MSE
@@ -29,11 +31,13 @@ Partial Module MOD_DeepCalculator
         stiffness_Allen
         stiffness_EC7_ISO21002
     End Enum
+    ' Stage.Resist_PressureMethod: 0 Ko, 1 Kp, 2 Ko x Resist_Ko_M, 3 Kp / Resist_KpDIV, 4 user,
+    ' 5 passive slopes
     Public Enum MPass
-        Rankine_Classic_ComboLessPassive
-        FHWA_CurveKpm
-        CUSTOM
-        SLOPED
+        Rankine_Classic_ComboLessPassive = 1
+        FHWA_CurveKpm = 3
+        CUSTOM = 4
+        SLOPED = 5
     End Enum
     Public Enum RT_WallTypes
         RT_EVR_WALL_TYPE
@@ -46,15 +50,16 @@ Partial Module MOD_DeepCalculator
         _English
         _Metric
     End Enum
+    ' Soil.SoilType 1, clay (the soil that is taken undrained)
     Public Enum SoilTypeBulk
-        UnDrained
+        UnDrained = 1
     End Enum
     Public Enum MRest
-        At_Rest
-        At_Rest_WithM
+        At_Rest = 0
+        At_Rest_WithM = 2
     End Enum
     Public Enum GenericSoilTypeEnum
-        cClay
+        cClay = 1
     End Enum
     Public Enum DesignSectionShapeType
         Oval_fromTwoWalls
@@ -78,8 +83,9 @@ Partial Module MOD_DeepCalculator
     Public Enum E_SoilType
         softclay
     End Enum
+    ' Wall.WallType 7, the retaining (gravity) wall
     Public Enum Def_WallType
-        UserDefined7_GravityWall
+        UserDefined7_GravityWall = 7
     End Enum
 End Module
 Partial Module MOD_DeepCalculator
@@ -90,8 +96,9 @@ Partial Module MOD_DeepCalculator
         Allen_Horiz_Pressure
         Allen_diagram_ver11_2020
     End Enum
+    ' Water.Mode 1, hydrostatic
     Public Enum Water_Option
-        Hydrostatic
+        Hydrostatic = 1
     End Enum
     Public Enum eReinforcementType
         Steelstrip

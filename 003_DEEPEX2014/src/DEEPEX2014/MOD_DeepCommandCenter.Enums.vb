@@ -9,14 +9,16 @@ Partial Module MOD_DeepCommandCenter
     End Class
 End Module
 Partial Module MOD_DeepCommandCenter
+    ' Stage.RESIST_KP_EQUATION_DFR: commands 29 and 30 set 1 and 3, or 0 (Coulomb) when turned
+    ' off; the four other commands' members keep their former numbers.
     Public Enum DFRdefinitions
-        KpExp
-        KpRes
-        TerzRes
-        PohlRes
-        KpLinear
-        Coulomb
-        Custom
+        KpExp = 0
+        KpRes = 1
+        TerzRes = 2
+        PohlRes = 3
+        KpLinear = 1
+        Coulomb = 0
+        Custom = 3
     End Enum
     Public Enum WallBeamTypes
         SlidingBlock
@@ -25,12 +27,13 @@ Partial Module MOD_DeepCommandCenter
         Multi_Prop
         Lim_equilibrium
     End Enum
+    ' Stage.DriveType_PressuresBelowGrade as commands 26, 27, 28, 80 and 39 set it (0, 2, 1, 4, 3)
     Public Enum TypeKaKp
-        ConstantP1
-        PressuresAtDrivingSide_Triangular
-        ConstantP2
-        KaBelowGrade
-        AVERAGE_SOIL
+        ConstantP1 = 0
+        PressuresAtDrivingSide_Triangular = 2
+        ConstantP2 = 1
+        KaBelowGrade = 4
+        AVERAGE_SOIL = 3
     End Enum
     Public Enum BeamWallAnalysis
         Cracking

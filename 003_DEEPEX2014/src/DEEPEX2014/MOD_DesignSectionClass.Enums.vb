@@ -6,8 +6,9 @@ Partial Module MOD_DesignSectionClass
             Left
             Right
         End Enum
+        ' Stage.RESIST_KP_EQUATION_DFR 4, the EC7 analytical equation
         Public Enum KA_KP_Equation
-            EC7_FR2
+            EC7_FR2 = 4
         End Enum
         Public Enum enumShape
             Cylinder
@@ -50,12 +51,13 @@ Partial Module MOD_DesignSectionClass
         ElasticSupport
         Strutshore
     End Enum
+    ' Slab and PileCapMicroPile are Support.Type codes (TYPE_SLAB 3, TYPE_PILE 7)
     Public Enum eType
-        Slab
-        K_Element
-        HingedRodElement
-        PileCapMicroPile
-        CantileverTaper
+        Slab = 3
+        K_Element = 1
+        HingedRodElement = 2
+        PileCapMicroPile = 7
+        CantileverTaper = 4
     End Enum
     Public Enum RT_WALL_TYPE
         GRAVITY

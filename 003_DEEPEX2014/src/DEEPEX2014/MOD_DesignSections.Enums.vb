@@ -10,13 +10,15 @@ Partial Module MOD_DesignSections
         Spring
         LoadingPotential
     End Enum
+    ' Stage.RESIST_KP_EQUATION_DFR: 0 Coulomb (any code not listed), 1 Caquot, 2 DM7.2 charts,
+    ' 3 Lancellotta, 4 EC7 analytical, 5 EC7 Orr; dasKp, which no caller gives a code, takes 6.
     Public Enum Kp_Equations_DFR
-        Lancellotta
-        ButteeTable
-        CaquotKerisel
-        EC7
-        EC7_Orr
-        dasKp
+        Lancellotta = 3
+        ButteeTable = 2
+        CaquotKerisel = 1
+        EC7 = 4
+        EC7_Orr = 5
+        dasKp = 6
     End Enum
     Public Enum DeepEx2ModelState
         iNotAnalyzed
@@ -50,8 +52,9 @@ Partial Module MOD_DesignSections
         NotSet
         UserDefined_1
     End Enum
+    ' RT_Wall.GeneralType 2, the pile supported wall
     Public Enum Retaining_Type
-        SOLIDER_PILE_WALL_PASSIVE
+        SOLIDER_PILE_WALL_PASSIVE = 2
     End Enum
     Public Enum enSectionShape
         CircleWallColumn
@@ -64,11 +67,12 @@ Partial Module MOD_DesignSections
     End Enum
 End Module
 Partial Module MOD_DesignSections
+    ' Wall.WallType: 4 diaphragm, 7 retaining wall; CP and SOE keep their former numbers
     Public Enum enmRetainingType
-        CP
-        DW
-        RTW
-        SOE
+        CP = 0
+        DW = 4
+        RTW = 7
+        SOE = 3
     End Enum
     Public Enum WFsectionType
         DoubleChannel
