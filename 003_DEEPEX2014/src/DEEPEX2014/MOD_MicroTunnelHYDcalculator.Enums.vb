@@ -1,9 +1,10 @@
 ' Enumerations that callers of this type name and no file held; members as the callers use them.
 Namespace DEEPEX2014
 Partial Module MOD_MicroTunnelHYDcalculator
+    ' UtilitySection.TYPE, the utility form's type list: 0 Steel, 1 HDPE
     Public Enum eUtilityType
-        HDPE
-        Steel
+        HDPE = 1
+        Steel = 0
     End Enum
     Public Enum eLoadType
         LiveLoad

@@ -1,15 +1,17 @@
 ' Enumerations that callers of this type name and no file held; members as the callers use them.
 Namespace DEEPEX2014
 Partial Module MOD_PARATIE
+    ' AXISYM is the design section's ShapeType 2 (axisymmetric, as SHPTYPE.AXISYM); the section
+    ' kinds keep their former numbers.
     Public Enum enumSectionType
-        AXISYM
-        CircularVoid
-        Box_I_Section
-        linear_Rectangular_Bar
-        W
-        Pipe_Round_Section
-        Solid_Square_Section
-        Solid_Rectangle
+        AXISYM = 2
+        CircularVoid = 1
+        Box_I_Section = 2
+        linear_Rectangular_Bar = 3
+        W = 4
+        Pipe_Round_Section = 5
+        Solid_Square_Section = 6
+        Solid_Rectangle = 7
     End Enum
     Public Enum AppliedToWall
         BOTH

@@ -7,9 +7,10 @@ Partial Module MOD_RCsolver_Calculations
     End Enum
 End Module
 Partial Module MOD_RCsolver_Calculations
+    ' ConcreteSection.Type of an element's sections: 0 rectangular, 4 circular
     Public Enum CE_Section_Type
-        Circular
-        Rectangular
+        Circular = 4
+        Rectangular = 0
     End Enum
     Public Enum ConcreteStructureDuctilityClass
         DCH
@@ -33,8 +34,9 @@ Partial Module MOD_RCsolver_Calculations
         TxChord
         CIRCULAR
     End Enum
+    ' ConcreteSection.Type 4, the circular column (bars on a circle)
     Public Enum enumSectionTypes
-        Circular_line
+        Circular_line = 4
     End Enum
     Public Enum eACIcodes
         AREMA_2015
@@ -49,8 +51,9 @@ Partial Module MOD_RCsolver_Calculations
         ConcreteGirder
         TeeBeam
     End Enum
+    ' ResetProjectInfo's unit system 1, English (US)
     Public Enum eUnitGeneral
-        English_US
+        English_US = 1
     End Enum
     Public Enum PrestressingType
         NON_PRESTRESSED
