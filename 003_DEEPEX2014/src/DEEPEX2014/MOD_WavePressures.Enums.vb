@@ -15,23 +15,27 @@ Partial Module MOD_WavePressures
         rock
         reef
     End Enum
+    ' Hdesign_Option as the design wave box lists it (Hdesign_User 0 ... Hdesign_Hs 3).
     Public Enum DesignWaveOption
-        Leidraad
-        MeanFirstThird
-        MeanZero
-        UserInput
+        Leidraad = 1
+        MeanFirstThird = 2
+        MeanZero = 3
+        UserInput = 0
     End Enum
+    ' Wave side as the wave routines pass it: -1 left of the wall, 1 right.
     Public Enum CROSSSECTION_WATER_SIDE
-        WATER_SIDE_LEFT
-        WATER_SIDE_RIGHT
+        WATER_SIDE_LEFT = -1
+        WATER_SIDE_RIGHT = 1
     End Enum
+    ' Project unit system 1 is feet.
     Public Enum DistanceUnitSystem
-        Imperial_ft
+        Imperial_ft = 1
     End Enum
 End Module
 Partial Module MOD_WavePressures
+    ' DesignMethod_Seaward_SainFlouMcConnell.
     Public Enum WaveBaseMethod
-        Sainflou_McConnell
+        Sainflou_McConnell = 1
     End Enum
 End Module
 End Namespace

@@ -1,8 +1,10 @@
 ' Enumerations that callers of this type name and no file held; members as the callers use them.
 Namespace DEEPEX2014
 Partial Module MODsoils
+    ' Soil.SoilType codes, in the order of the soil type box: 0 sand, 1 clay (drained and
+    ' undrained), 2 silt, 3 gravel, 4 intermediate geo-material, 5 rock.
     Public Enum General_SoilType
-        Undrained
+        Undrained = 1
     End Enum
     Public Enum SoilClassification
         sands
@@ -11,13 +13,13 @@ Partial Module MODsoils
         Clay
     End Enum
     Public Enum eSoilType
-        CPGA_MATERIAL
-        eCohesive
-        Clay
-        Sand
+        CPGA_MATERIAL = 0
+        eCohesive = 1
+        Clay = 1
+        Sand = 0
     End Enum
     Public Enum enuSoilType
-        CLAY
+        CLAY = 1
     End Enum
 End Module
 Partial Module MODsoils
@@ -37,26 +39,30 @@ Partial Module MODsoils
 End Module
 Partial Module MODsoils
     Public Enum SOILtype
-        CLAY
-        GRAVEL
-        SILT
-        Undrained
-        SAND
-        IGM
-        ROCK
+        CLAY = 1
+        GRAVEL = 3
+        SILT = 2
+        Undrained = 1
+        SAND = 0
+        IGM = 4
+        ROCK = 5
     End Enum
 End Module
 Partial Module MODsoils
+    ' Soil.SoilType codes: 1 the clay whose undrained strength Su applies, 5 the rock whose
+    ' Hoek-Brown strength model converts to friction and cohesion.
     Public Enum InputMethodEnum
-        Undrained_Su
-        HoekBrown
+        Undrained_Su = 1
+        HoekBrown = 5
     End Enum
 End Module
 Partial Module MODsoils
+    ' Soil.RockStrengthModel as the rock strength box lists it: 1 Hoek-Brown, 2 Hoek-Brown
+    ' generalized (GSI), 3 the later generalized criterion (0 is cohesion and friction).
     Public Enum BarAV_Compute_Enum
-        HoekBrownBarAV
-        Eberhardt2015
-        SGI2
+        HoekBrownBarAV = 1
+        Eberhardt2015 = 3
+        SGI2 = 2
     End Enum
     Public Enum GEOMATERIAL_MODELS
         PM4Silt

@@ -16,9 +16,10 @@ Partial Module ModMain
         English = 1
         ImperialLbsInch = 1
     End Enum
+    ' Soil.SoilType codes: 1 clay (cohesive), 5 rock.
     Public Enum enumSoilType
-        IsCohesive_
-        Rock
+        IsCohesive_ = 1
+        Rock = 5
     End Enum
     Public Enum enmWaterProfile
         Custom
