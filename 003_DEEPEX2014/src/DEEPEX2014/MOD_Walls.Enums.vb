@@ -1,53 +1,61 @@
 ' Enumerations that callers of this type name and no file held; members as the callers use them.
 Namespace DEEPEX2014
 Partial Module MOD_Walls
+    ' Wall.WallType codes (0 soldier pile, 1 steel sheets, 2 secant, 3 tangent, 4 diaphragm, 5 SPTC,
+    ' 6 custom); names no caller ties to a code keep the number of their place.
     Public Enum WallTypes
-        WALL_TYPE_SECANT_PILE
-        WALL_TYPE_SPTC
-        Secant
-        SoldierPile
-        UserDefined
-        SHEETPILE
-        SOLDIER_PILE
-        IBeamPile
-        TangentPile
-        SecantPile
-        Bearing_Pile
-        Drilled_Pile
-        Lagging
-        Slurry
+        WALL_TYPE_SECANT_PILE = 2
+        WALL_TYPE_SPTC = 5
+        Secant = 2
+        SoldierPile = 0
+        UserDefined = 6
+        SHEETPILE = 1
+        SOLDIER_PILE = 0
+        IBeamPile = 7
+        TangentPile = 3
+        SecantPile = 2
+        Bearing_Pile = 10
+        Drilled_Pile = 11
+        Lagging = 12
+        Slurry = 4
     End Enum
+    ' Wall.WallType codes as the wall stiffness, area and thickness cases read the wall: soldier pile 0,
+    ' sheets 1, secant (contiguous) 2, tangent 3, diaphragm plate 4, SPTC (beams in concrete) 5,
+    ' combined 8, box 9, plate/timber sheets 10, corrugated 12; the jet-grouting wall, slab and lining
+    ' have no wall code (numbers of their own).
     Public Enum Muro_Method
-        MURO_GEO_JET_GROUTING_WALL
-        MURO_SOLDIER
-        MURO_WALL
-        MURO_CONTIGUOUS
-        MURO_TIRANTI
-        MURO_DINPLATE
-        MURO_PILA
-        MURO_SOLETTA
-        MURO_GEO_COMBINED_SPWALL
-        MURO_GEO_BOX_SPWALL
-        MURO_GENERIC_SHEETPILE
-        MURO_GEO_CORRUG_SPWALL
-        MURO_LINING
+        MURO_GEO_JET_GROUTING_WALL = 20
+        MURO_SOLDIER = 0
+        MURO_WALL = 1
+        MURO_CONTIGUOUS = 2
+        MURO_TIRANTI = 3
+        MURO_DINPLATE = 4
+        MURO_PILA = 5
+        MURO_SOLETTA = 21
+        MURO_GEO_COMBINED_SPWALL = 8
+        MURO_GEO_BOX_SPWALL = 9
+        MURO_GENERIC_SHEETPILE = 10
+        MURO_GEO_CORRUG_SPWALL = 12
+        MURO_LINING = 22
     End Enum
     Public Enum LaggingType
         Timber
         reinforcedConcrete
         Steel
     End Enum
+    ' Wall.WallType codes where the preferred-size lists tie them (0 soldier pile, 4 diaphragm);
+    ' the rest keep the number of their place.
     Public Enum WallTypeEnum
-        sheetPile_NZ
-        TimberPile_US
-        sheetPile_JP_TYPE
-        sheetPile
-        NotUsed
-        Secant_RC
-        Tangent_RC
-        Soldierpile
-        ConcreteSlurry
-        Tieback
+        sheetPile_NZ = 0
+        TimberPile_US = 1
+        sheetPile_JP_TYPE = 2
+        sheetPile = 3
+        NotUsed = 4
+        Secant_RC = 5
+        Tangent_RC = 6
+        Soldierpile = 0
+        ConcreteSlurry = 4
+        Tieback = 9
     End Enum
     ' The codes Wall.WallType holds (the wall form's choices and Update_WallCapacity_V's cases).
     Public Enum eWallType
