@@ -40,8 +40,9 @@ Partial Module MOD_SlopeStabl
         Wall_SoilNail_Elev
         WallLoadReinforcement
     End Enum
+    ' SUP_Type 3, for which the other slice-loading routines place no support forces either.
     Public Enum eTypeOfBearingSupport
-        LimitEquilibriumWinkler
+        LimitEquilibriumWinkler = 3
     End Enum
 End Module
 ' The number precision the slope searches run with (the project's setting); .NET arithmetic is

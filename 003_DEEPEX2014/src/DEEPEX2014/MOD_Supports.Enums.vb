@@ -111,7 +111,7 @@ Partial Module MOD_Supports
         Support_SoilNail = 8
         Support_Jetting = 9
         Support_ConcretePile = 10
-        none = 27
+        none = 3 ' a slope search's SUP_Type with support forces ignored
         ActionPlane = 0
         DropBar = 1
         Passive = 2
