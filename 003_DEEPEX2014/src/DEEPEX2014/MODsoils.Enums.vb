@@ -74,10 +74,11 @@ Partial Module MODsoils
         EllipseFunct
         Discrete
     End Enum
+    ' Soil.Model: 0 elastic-plastic, 1 exponential, 3 exponential small strain (the two that scale E with stress).
     Public Enum ModelTypes
-        Elastic
-        StressDependentPower
-        StressDependentHyperbolic
+        Elastic = 0
+        StressDependentPower = 1
+        StressDependentHyperbolic = 3
     End Enum
     Public Enum Soil_Type_Info
         GeoGridSoil

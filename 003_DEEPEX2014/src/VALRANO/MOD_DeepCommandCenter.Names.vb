@@ -1,20 +1,24 @@
-' Pressure methods and water modes the command center names and no file held; water modes numbered by the stage codes they set.
+' Pressure methods and water modes the command center names and no file held, numbered by the stage codes they set.
 Namespace DEEPEX2014
 Partial Module MOD_DeepCommandCenter
+    ' Stage drive/resist pressure codes (MOD_Stages Drive_/Resist_ constants) that each menu command sets:
+    ' Ka/at rest 0, Ko/Kp 1, Peck/custom Ko 2, trapezoid 3, user 4, two-step 5, FHWA 6, adaptive
+    ' apparent 7, Ka factor 9, two-step user 12; resist user Kp 4, passive slope 5. The Kp-factor
+    ' command (Resist_KpMult 3) shares Standard with the FHWA command.
     Public Enum PressureMethods
-        Rankine
-        Coulomb
-        ConsolidationPressures
-        Terzaghi2
-        Tschebotarioff
-        Terzaghi
-        Standard
-        IteratedCoulomb
-        Inclined_Rankine
-        Brake
-        CapeRecon
-        CapeResist
-        AnchBlock
+        Rankine = 0
+        Coulomb = 1
+        ConsolidationPressures = 2
+        Terzaghi2 = 3
+        Tschebotarioff = 5
+        Terzaghi = 4
+        Standard = 6
+        IteratedCoulomb = 7
+        Inclined_Rankine = 9
+        Brake = 12
+        CapeRecon = 7
+        CapeResist = 4
+        AnchBlock = 5
     End Enum
     ' Stage Water.Mode codes as the calculator reads them (1 hydrostatic, 2 simplified 1D flow,
     ' 3 full 2D flow net, 4 user pressures, 5 balanced, 6 balanced with wall thickness, 7 FEM
