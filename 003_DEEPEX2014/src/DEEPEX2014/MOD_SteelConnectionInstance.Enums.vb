@@ -1,8 +1,9 @@
 ' Enumerations that callers of this type name and no file held; members as the callers use them.
 Namespace DEEPEX2014
 Partial Module MOD_SteelConnectionInstance
+    ' ConnectionBeamType as the stub box lists it: 3 H beam with cover plate.
     Public Enum HORIZONTALBEAMTYPE
-        COVERPLATE
+        COVERPLATE = 3
     End Enum
 End Module
 Partial Module MOD_SteelConnectionInstance
@@ -23,11 +24,13 @@ Partial Module MOD_SteelConnectionInstance
         HSUB
         VSUB
     End Enum
+    ' ConnectionBeamType as the stub box lists it: 0 no stub (the strut's own beam), 1 knife plate (a flat
+    ' connector), 2 H beam stub (the connector beam), 3 H beam with cover plate.
     Public Enum EnumConnectionBeamType
-        SAMEASSTRUT
-        SPECIFIED
-        SPECIFIEDISFLAT
-        SAMEASSTRUTBUTISFLAT
+        SAMEASSTRUT = 0
+        SPECIFIED = 2
+        SPECIFIEDISFLAT = 1
+        SAMEASSTRUTBUTISFLAT = 3
     End Enum
     Public Enum W2WStiffnerType
         BotLeftPL
