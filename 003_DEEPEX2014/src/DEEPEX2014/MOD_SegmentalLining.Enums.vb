@@ -39,8 +39,9 @@ Partial Module MOD_SegmentalLining
         Addditive
         Both_Ways_Varying
     End Enum
+    ' Segment RADIUS_TYPE as its box lists it: 0 external, 1 internal, 2 center.
     Public Enum RADIAL_DEF
-        Center_To_Segment
+        Center_To_Segment = 2
     End Enum
     Public Enum TAPER_DEFINTION
         Angle_Defined

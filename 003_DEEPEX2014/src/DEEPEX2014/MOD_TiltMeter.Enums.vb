@@ -25,8 +25,9 @@ Partial Module MOD_TiltMeter
 End Module
 Partial Module MOD_TiltMeter
     Partial Class SensorCollection
+        ' Sensor input format as its box lists it: 4 LoadSensing node file of crack meters.
         Public Enum INPUT_FORMATS
-            LoadSensing_CrackMeter
+            LoadSensing_CrackMeter = 4
         End Enum
         Public Enum GENERAL_TYPES
             TiltM
@@ -86,8 +87,9 @@ Partial Module MOD_TiltMeter
     Public Enum GeneralType
         Tilt
     End Enum
+    ' YieldPoint instrument type as its box lists it: 1 tiltmeter.
     Public Enum YieldPointInstrumentTypes
-        TiltMeter4D_3D
+        TiltMeter4D_3D = 1
     End Enum
 End Module
 Partial Module MOD_TiltMeter
@@ -110,8 +112,9 @@ Partial Module MOD_TiltMeter
     Public Enum INSTRUMENT_TYPES
         YieldPoint
     End Enum
+    ' YieldPoint instrument type as its box lists it: 3 strain gage.
     Public Enum INI_YIELD_POINT_INSTRUMENT_TYPE
-        INI_YIELD_POINT_INSTRUMENT_TYPE_STRAIN_GAUGE
+        INI_YIELD_POINT_INSTRUMENT_TYPE_STRAIN_GAUGE = 3
     End Enum
 End Module
 End Namespace

@@ -14,12 +14,14 @@ Partial Module MOD_Tunnels
     End Class
 End Module
 Partial Module MOD_Tunnels
+    ' TunnelSection.SHAPE_TYPE as the shape box lists it (0 circular, 1 rectangular, 2 horse shoe, 3 oval,
+    ' 4 user, which the SEM wizard's generic section takes); the unlined generic has no box entry.
     Public Enum TECGeometryType
-        CIRCULAR
-        HORSESHOE
-        GENERIC
-        BOX_RECTANGULAR
-        GENERIC_NOLINING
+        CIRCULAR = 0
+        HORSESHOE = 2
+        GENERIC = 4
+        BOX_RECTANGULAR = 1
+        GENERIC_NOLINING = 5
     End Enum
     Public Enum TunnelModelDescriptionType
         Reinforcement

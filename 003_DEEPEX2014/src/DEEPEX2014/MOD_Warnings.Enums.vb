@@ -4,8 +4,9 @@ Partial Module MOD_Warnings
     Public Enum eTypeSup
         Fixed_or_Tieback
     End Enum
+    ' Design section ShapeType 2, the circular (axisymmetric) shaft.
     Public Enum eAxisType
-        Axisymmetric
+        Axisymmetric = 2
     End Enum
     Public Enum SeepageType
         SeepageLine

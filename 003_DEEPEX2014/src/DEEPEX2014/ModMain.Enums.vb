@@ -1,8 +1,9 @@
 ' Enumerations that callers of this type name and no file held; members as the callers use them.
 Namespace DEEPEX2014
 Partial Module ModMain
+    ' Map source as its box lists it: 1 online map service.
     Public Enum MapProvCode
-        GMap
+        GMap = 1
     End Enum
     Public Enum TypeInteraction
         Steel_Strips

@@ -186,19 +186,22 @@ Partial Module Reports
     End Enum
 End Module
 Partial Module Reports
+    ' Embankment load type as its box lists it: 0 one way, 1 two way, 2 elastic, 3 AREMA.
     Public Enum EEmbankmentLoadType
-        AREMA
-        Boussinesq
-        One_Way
-        Two_Way
+        AREMA = 3
+        Boussinesq = 2
+        One_Way = 0
+        Two_Way = 1
     End Enum
+    ' Building damage mode as its box lists it: 0 none, 1 the design section, 2 the 3D model.
     Public Enum BuildingDamageAnalysisMode_enum
-        Damage_none
-        Damage_From3D
-        Damage_WallLength
+        Damage_none = 0
+        Damage_From3D = 2
+        Damage_WallLength = 1
     End Enum
+    ' Map source as its box lists it: 1 online map service.
     Public Enum TopoMapType
-        GMP
+        GMP = 1
     End Enum
     Public Enum SUBWAY_CALCULATION_TYPE
         DO_NOT_PERFORM
@@ -210,8 +213,9 @@ Partial Module Reports
     Public Enum enumProjectType
         Way
     End Enum
+    ' Jack type as its box lists it: 1 mechanical.
     Public Enum enumJackType
-        MechanicalJack
+        MechanicalJack = 1
     End Enum
     Public Enum APP_INTERACTION_TYPE
         XYGRID_LINES
