@@ -2,8 +2,9 @@
 Namespace DEEPEX2014
 Partial Module MOD_WaleBeams
     Partial Class WaleSupport
+        ' Wale support BendingType as its box lists it: 1 fixed ends (the report's -w L^2/12).
         Public Enum TypeBendingSupport
-            tsWelded
+            tsWelded = 1
         End Enum
     End Class
 End Module

@@ -1,11 +1,13 @@
 ' Enumerations that callers of this type name and no file held; members as the callers use them.
 Namespace DEEPEX2014
 Partial Module MOD_WallPerimeters
+    ' Wall segment ArchMode as the arching box lists it: 0 arching ignored, 1 and 2 the two EAB corner
+    ' modes, 3 user reduction at the corners, 4 user reduction at the center (the panels the box shows).
     Public Enum ArchingModeTYPE
-        LinearArchAlongWall
-        ParabolaArchAlongWall
-        LinearArchAlongWall_Center
-        LinearArchAlongWall_Corner
+        LinearArchAlongWall = 1
+        ParabolaArchAlongWall = 2
+        LinearArchAlongWall_Center = 4
+        LinearArchAlongWall_Corner = 3
     End Enum
 End Module
 Partial Module MOD_WallPerimeters
