@@ -19,16 +19,18 @@ Partial Module MOD_Supports
             Struty = TYPE_RAKER
             Tieback = TYPE_TIEBACK
         End Enum
+        ' Support.Type codes as the slope search places support forces: tieback 0 (force and its free length),
+        ' strut 1, the three MSE reinforcements 8-10; the rest keep their place (4 fixed and 5 spring act at angle 0).
         Public Enum SupportKindType
-            STRUT
-            ANCHOR_CablesTieBack
-            MASONRY_CLEVIS_TO_CABLE
-            ANCHOR_BackTieback
-            PermanentTied_BackAnchor
-            PermanentFreeAnchorKABLE
-            MSE_Reinforcement_Type
-            MSE_GeoGrid_Type
-            MSE_ShotCFGreinforcement
+            STRUT = 1
+            ANCHOR_CablesTieBack = 0
+            MASONRY_CLEVIS_TO_CABLE = 2
+            ANCHOR_BackTieback = 3
+            PermanentTied_BackAnchor = 4
+            PermanentFreeAnchorKABLE = 5
+            MSE_Reinforcement_Type = 8
+            MSE_GeoGrid_Type = 9
+            MSE_ShotCFGreinforcement = 10
         End Enum
         ' Support.Type codes: ANCHORAGE the tieback (TYPE_TIEBACK); the imported raker, strut, slab
         ' and tieback take TYPE_RAKER, Type_STRUT, TYPE_SLAB and TYPE_TIEBACK.
@@ -66,16 +68,19 @@ Partial Module MOD_Supports
         GENERAL = 15
         MSE = 16
     End Enum
+    ' Support.Type codes as the engine's support forces are read back: the tieback (0) as a wire and the
+    ' raker (2) as a brace along their angle, strut 1 and slab 3 with the sign turned, fixed 4 and spring 5
+    ' as read; the other kinds have no Support.Type code (numbers of their own).
     Public Enum S_TYPES
-        AH
-        Spring
-        RotSpring
-        Fixed
-        AHline
-        Pline
-        Uline
-        Wire
-        Brace
+        AH = 11
+        Spring = 5
+        RotSpring = 12
+        Fixed = 4
+        AHline = 1
+        Pline = 3
+        Uline = 13
+        Wire = 0
+        Brace = 2
     End Enum
 End Module
 Partial Module MOD_Supports
@@ -146,11 +151,12 @@ Partial Module MOD_Supports
     End Enum
 End Module
 Partial Module MOD_Supports
+    ' Support.Type codes: 3 the slab (treated as a plug), 8-10 the three soil reinforcements.
     Public Enum TpSupport
-        e_SoilReinforcement_Strap
-        e_SoilReinforcement_Anchor
-        e_MSE_Wall
-        e_Slab
+        e_SoilReinforcement_Strap = 8
+        e_SoilReinforcement_Anchor = 9
+        e_MSE_Wall = 10
+        e_Slab = 3
     End Enum
     Public Enum dxSectionType
         RectSLAB
