@@ -23,12 +23,14 @@ Partial Module MOD_SupportElement
     Public Enum SupportElemType
         HelicalPile
     End Enum
+    ' SupportElement.Type codes as the 3D project sets them: 1 the column taken as a strut, 4 the pile;
+    ' nailing and rock bolts build nothing and have no code here (numbers of their own).
     Public Enum SElemType
-        Tieback
-        Nailing
-        Piles
-        Rockbolts
-        Struts
+        Tieback = 0
+        Nailing = 20
+        Piles = 4
+        Rockbolts = 21
+        Struts = 1
     End Enum
 End Module
 Partial Module MOD_SupportElement
