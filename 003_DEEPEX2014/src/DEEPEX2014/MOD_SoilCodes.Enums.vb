@@ -7,10 +7,12 @@ Partial Module MOD_SoilCodes
         Use_soil_Tab
         c_phi_TOTAL_STRESS
     End Enum
+    ' ConsequenceFactorType as the code tables list it and the consequence form reads it: 0 none, 1 external
+    ' loads only, 2 loads and driving earth pressures.
     Public Enum CodeConsequenceFactorType
-        NONE
-        SCALESCOUREARTH
-        SCALELOADONLY
+        NONE = 0
+        SCALESCOUREARTH = 2
+        SCALELOADONLY = 1
     End Enum
     Public Enum eCalculationType
         RetainingWall
@@ -21,11 +23,13 @@ Partial Module MOD_SoilCodes
     Public Enum SoilCodeDefinitions
         PENDOT
     End Enum
+    ' BasalFS_equation codes as Calculate_BasalFSIndex reads them: 0 basic, 1 Chinese code Prandtl,
+    ' 2 circular slope, 3 Prandtl.
     Public Enum BasalFSeq
-        Standard
-        Prandtl
-        PrandtlCN
-        Circular
+        Standard = 0
+        Prandtl = 3
+        PrandtlCN = 1
+        Circular = 2
     End Enum
     Public Enum SUPCON
         SLTIE

@@ -7,19 +7,21 @@ Partial Module MODgraphs
     Public Enum SpecialCustom
         NONE
     End Enum
+    ' Series MarkStyle as the graph draws it: 0 none, 1 plus (cross), 2 X, 3 square, 4 circle, 5 triangle.
     Public Enum MyMarkStyle
-        [Empty]
-        Circle
-        Triangle
-        Square
-        Cross
+        [Empty] = 0
+        Circle = 4
+        Triangle = 5
+        Square = 3
+        Cross = 1
     End Enum
     Public Enum LegendPosition
         NoDraw
     End Enum
+    ' Series MarkStyle as the graph draws it: 0 none, 1 plus (cross), 2 X, 3 square, 4 circle, 5 triangle.
     Public Enum MarkerStyle
-        SolidCircle
-        Square
+        SolidCircle = 4
+        Square = 3
     End Enum
 End Module
 Partial Module MODgraphs
