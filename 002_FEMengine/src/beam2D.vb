@@ -1,4 +1,4 @@
-Imports System.Math
+﻿Imports System.Math
 Imports MathNet.Numerics
 Imports MathNet.Numerics.LinearAlgebra
 Imports MathNet.Numerics.LinearAlgebra.Double
@@ -224,11 +224,12 @@ Public Class beam2D : Inherits Element
     End Sub
     ''' <summary>
     ''' Gives 0 for a node not on this element or a dofid outside 0 to 2. It reads committed Fi, not
-    ''' trial Fitemp.
+    ''' trial Fitemp, less the nodal share of the element's distributed load while the element is on.
     ''' </summary>
     Public Overrides Function returnForceContributiontoDOF(ByVal nodeid As Integer, ByVal dofid As Integer) As Double
 
         Dim Resf As Double
+        Dim Fi As DenseMatrix = If(isElementOn, Me.Fi - CType(getDistributedLoad(), DenseMatrix), Me.Fi)
         If nodeid = nodesId(0) Then
             If dofid = 0 Then
                 Resf = Fi.Item(0, 0)
