@@ -1,4 +1,4 @@
-Imports System.ComponentModel
+﻿Imports System.ComponentModel
 Imports System.IO
 Imports MathNet.Numerics.LinearAlgebra
 Imports MathNet.Numerics.LinearAlgebra.Double
@@ -189,8 +189,9 @@ Public Class Main
     End Sub
 
     Private Sub backgroundprocessworker_Finished(sender As Object, e As RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
-        ' RunWorkerCompleted fires after a normal finish, a cancel or an exception alike. e.Error
-        ' and e.Cancelled are not read, so every path writes the report and exits.
+        ' RunWorkerCompleted fires after a normal finish, a cancel or an exception alike. An
+        ' exception of the analysis is written to the report; every path writes it and exits.
+        If e.Error IsNot Nothing Then RichTextBox1.Text += vbCr & vbLf & e.Error.ToString
         Dim lines = RichTextBox1.Text.Split(vbCrLf.ToCharArray(), StringSplitOptions.RemoveEmptyEntries)
         Dim filesavename As String
         If CorectArguments Then

@@ -55,6 +55,7 @@ Namespace DEEPEX2014
         End Function
 
         Function getWallNode(ByVal xo, ByVal yo) As Object
+            Dim i As Integer
             For i = 0 To wallNodes.Count - 1
                 If Math.Round(wallNodes(i).x, 6) = Math.Round(xo, 6) And Math.Round(wallNodes(i).y, 6) = Math.Round(yo, 6) Then
                     Return wallNodes(i)
@@ -68,6 +69,7 @@ Namespace DEEPEX2014
         ''' order of wallNodesO.
         ''' </summary>
         Public Sub CreateNodes(ByRef nodeid, ByRef Nodes, ByRef wallNodesO, ByVal yFbaseWall, ByVal yibaseWall)
+            Dim i As Integer
             For i = 0 To wallNodesO.Count - 1
                 If (Math.Round(wallNodesO(i).y, 5) >= Math.Round(ywF, 5)) And (Math.Round(wallNodesO(i).y, 5) <= Math.Round(ywI, 5)) Then
                     ' Inside the base-wall range a separate node with a new id is made. A spring
@@ -80,10 +82,10 @@ Namespace DEEPEX2014
                         If FixrotBot = True And Math.Round(wallNodesO(i).y, 5) = Math.Round(ywF, 5) Then
                             ' The rotational spring is set only at a fixed end. For example, E=2e8
                             ' and I=1e-4 give 4*2e8*1e-4/0.1 = 8e5.
-                            SpringS = 4 * E * I / 0.1
+                            SpringS = 4 * E * Me.I / 0.1
                         End If
                         If FixrotTop = True And Math.Round(wallNodesO(i).y, 5) = Math.Round(ywI, 5) Then
-                            SpringS = 4 * E * I / 0.1
+                            SpringS = 4 * E * Me.I / 0.1
                         End If
                         ' The translational stiffness is 10*E*A in both directions. For example,
                         ' E=2e8 and A=0.01 give 2e7.
@@ -103,8 +105,9 @@ Namespace DEEPEX2014
         ''' gets none. Spring ids follow the beam ids.
         ''' </summary>
         Public Sub CreateElements(ByRef eleid)
+            Dim i As Integer
             For i = 0 To wallNodes.Count - 2
-                Elements.Add(New FEbeam(eleid, wallNodes(i).id, wallNodes(i + 1).id, E, A, I))
+                Elements.Add(New FEbeam(eleid, wallNodes(i).id, wallNodes(i + 1).id, E, A, Me.I))
                 eleid += 1
             Next
             For i = 0 To BaseWallContact.Count - 1
@@ -115,6 +118,7 @@ Namespace DEEPEX2014
         End Sub
 
         Public Sub record(ByVal outputFile)
+            Dim i As Integer
             For i = 0 To Elements.Count - 1
                 Elements(i).record(outputFile)
             Next
@@ -124,6 +128,7 @@ Namespace DEEPEX2014
         End Sub
 
         Public Sub deactivate(ByVal outputfile)
+            Dim i As Integer
             For i = 0 To Elements.Count - 1
                 outputfile.WriteLine("EleDeactivate " & Elements(i).eleid)
             Next
@@ -140,6 +145,7 @@ Namespace DEEPEX2014
         ''' Reads one line per slave node so the reader is positioned at the next block.
         ''' </summary>
         Public Sub importdisp(ByRef sr As StreamReader)
+            Dim i As Integer
             Dim p As String()
             For i = 0 To wallNodes.Count - 1
                 If SlaveNode(i) Then
@@ -149,6 +155,7 @@ Namespace DEEPEX2014
         End Sub
 
         Friend Sub importstress(ByRef WE As WallElement, ByRef sr As StreamReader, ByRef stg As Integer, ByRef S As Double)
+            Dim i As Integer
             Dim p As String()
             ' Lines come in reverse node order. With 5 nodes, i=1 writes index 3 (with VJ and MI
             ' at 4), and i=4 writes index 0 (with VJ and MI at 1).

@@ -141,6 +141,7 @@ Partial Friend Class FEbaseslab
     End Function
 
     Public Overrides Sub addMeshpointOnSlab(x As Double, y As Double)
+        Dim i As Integer
 
         For i = 0 To Me.meshimposednodes.Count - 1
             ' Points are compared at 7 decimals. Duplicates and points equal to either end are
@@ -173,6 +174,7 @@ Partial Friend Class FEbaseslab
     End Sub
 
     Public Overrides Function getNode(xo As Double, yo As Double)
+        Dim i As Integer
 
         ' Coordinates match at 6 decimals. When nothing matches, a message box is shown and
         ' Nothing is returned.
@@ -185,6 +187,7 @@ Partial Friend Class FEbaseslab
     End Function
 
     Public Overrides Sub AddinMesh(ByRef mesh As meshGMSH, ByRef walls As List(Of FEwall), ByRef gravitywalls As List(Of FEgravityWall))
+        Dim i As Integer
 
         'adds the segments of the slab in the mesh
 
@@ -300,6 +303,7 @@ Partial Friend Class FEbaseslab
     End Sub
 
     Public Overrides Sub CreateElements(ByRef eleid As Integer)
+        Dim i As Integer
 
         'create the beam elements for each of the GWs
 
@@ -334,6 +338,7 @@ Partial Friend Class FEbaseslab
     End Sub
 
     Public Overrides Sub record(outputFile As StreamWriter)
+        Dim i As Integer
 
         'write the element information in the TCL file
 
@@ -356,6 +361,7 @@ Partial Friend Class FEbaseslab
     End Sub
 
     Public Overrides Sub deactivateElements(outputfile As StreamWriter)
+        Dim i As Integer
 
         For i = 0 To Me.slabelements.Count - 1
             Me.slabelements.Item(i).deactivate(outputfile)
@@ -398,6 +404,7 @@ Partial Friend Class FEbaseslab
     End Sub
 
     Public Overrides Sub activateElements(outputfile As StreamWriter, stg As Integer)
+        Dim i As Integer
 
         'writes the uniform distributed load in the Tcl file
         If Me.wloads(stg) <> 0 Or Me.selfweight <> 0 Then
@@ -423,6 +430,7 @@ Partial Friend Class FEbaseslab
     End Sub
 
     Public Overrides Sub recordStage(outputFile As StreamWriter, ByVal stg As Integer)
+        Dim i As Integer
 
 
         ' An inactive slab deactivates every slab node, including both end nodes. An active one
@@ -502,6 +510,7 @@ Partial Friend Class FEbaseslab
     End Sub
 
     Public Overrides Sub import(ByRef stg As Integer, ByRef support As MOD_Supports.Support, ByRef sr As StreamReader)
+        Dim i As Integer
 
         Dim item() As String
 
@@ -650,6 +659,7 @@ Partial Friend Class FEbaseslab
     End Function
 
     Sub SortBydistanceWithId(ByRef xo As Double, ByRef yo As Double, ByRef nodelist As List(Of FENode))
+        Dim i As Integer
 
         'sort the list keeping track of the original ids
         Dim nodeWithdist As New List(Of FENode)

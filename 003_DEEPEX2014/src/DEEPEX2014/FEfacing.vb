@@ -379,6 +379,7 @@ Public Class FEfacing
 
 
     Friend Sub importStress(ByRef stg As Integer, ByRef sr As StreamReader)
+        Dim i As Integer
 
         Dim strArr() As String
 

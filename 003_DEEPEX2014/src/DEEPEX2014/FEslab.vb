@@ -96,6 +96,7 @@ Friend Class FEslab
     ''' Matches at 6 decimals. With no match, a message is shown and the function returns Nothing.
     ''' </summary>
     Overrides Function getNode(xo As Double, yo As Double) As Object
+        Dim i As Integer
         For i = 0 To slabnodes.Count - 1
             If Math.Round(slabnodes(i).x, 6) = Math.Round(xo, 6) And Math.Round(slabnodes(i).y, 6) = Math.Round(yo, 6) Then
                 Return slabnodes(i)
@@ -169,6 +170,7 @@ Friend Class FEslab
     ''' FindAddNodes.
     ''' </summary>
     Overrides Sub addMeshpointOnSlab(x As Double, y As Double)
+        Dim i As Integer
         For i = 0 To meshImposedNodes.Count - 1
             If Math.Round(x, 7) = Math.Round(meshImposedNodes(i).x, 7) Then
                 If Math.Round(y, 7) = Math.Round(meshImposedNodes(i).y, 7) Then
@@ -196,6 +198,7 @@ Friend Class FEslab
     ''' slabnodes.
     ''' </summary>
     Overrides Sub FindAddNodes(ByRef nodeid As Integer, ByRef nodes As List(Of FENode), ByRef walls As List(Of FEwall), ByRef gravitywalls As List(Of FEgravityWall), ByRef heelblocks As List(Of FEgravityWall))
+        Dim i As Integer
 
         ' Sorting runs before ids are handed out, so node ids increase from end i to end j.
         SortComNodes()
@@ -241,6 +244,7 @@ Friend Class FEslab
     ''' as 1, 2, 3.
     ''' </summary>
     Sub SortBydistanceWithId(ByRef xo As Double, ByRef yo As Double, ByRef nodelist As List(Of FENode))
+        Dim i As Integer
         Dim sortedlist As New List(Of FENode)
         For i = 0 To nodelist.Count - 1
             sortedlist.Add(New FENode(nodelist(i).id, nodelist(i).x, nodelist(i).y, 3))
@@ -269,10 +273,11 @@ Friend Class FEslab
 
     End Sub
     Overrides Sub CreateElements(ByRef eleid As Integer)
+        Dim i As Integer
         ' The bound simplifies to slabnodes.Count - 2, so there is one beam per consecutive node
         ' pair. Four nodes give three beams, each linking slabnodes(i) to slabnodes(i + 1).
         For i = 0 To slabelements.Count + slabnodes.Count - slabelements.Count - 2
-            slabelements.Add(New FEbeam(eleid, slabnodes(i).id, slabnodes(i + 1).id, E, A, I))
+            slabelements.Add(New FEbeam(eleid, slabnodes(i).id, slabnodes(i + 1).id, E, A, Me.I))
             eleid += 1
         Next
         'this block reserves the ids of two springs at the end nodes of the slab used for the symmetric model
@@ -287,20 +292,22 @@ Friend Class FEslab
         End If
     End Sub
     Overrides Sub record(outputFile As StreamWriter)
+        Dim i As Integer
 
         For i = 0 To slabelements.Count - 1
             slabelements(i).record(outputFile)
         Next
         If wallindex1 = -1 And ignoresymmetryFixity = False Then
-            outputFile.WriteLine("ElastoplasticSpring2D " & Nodei.id & " " & 1000 * E * A & " 0.001 " & 1000 * E * I & " 0 0 0")
+            outputFile.WriteLine("ElastoplasticSpring2D " & Nodei.id & " " & 1000 * E * A & " 0.001 " & 1000 * E * Me.I & " 0 0 0")
 
         End If
         If wallindex2 = -1 And ignoresymmetryFixity = False Then
-            outputFile.WriteLine("ElastoplasticSpring2D " & Nodej.id & " " & 1000 * E * A & " 0.001 " & 1000 * E * I & " 0 0 0")
+            outputFile.WriteLine("ElastoplasticSpring2D " & Nodej.id & " " & 1000 * E * A & " 0.001 " & 1000 * E * Me.I & " 0 0 0")
 
         End If
     End Sub
     Overrides Sub deactivateElements(outputfile As StreamWriter)
+        Dim i As Integer
         For i = 0 To slabelements.Count - 1
             slabelements(i).deactivate(outputfile)
         Next
@@ -312,6 +319,7 @@ Friend Class FEslab
         End If
     End Sub
     Overrides Sub activateElements(outputfile As StreamWriter, stg As Integer)
+        Dim i As Integer
 
         ' When wall load plus self weight is zero for this stage, no loads are written. wloads
         ' needs an entry for every stage index.
@@ -375,6 +383,7 @@ Friend Class FEslab
 
     End Sub
     Overrides Sub importDisp(ByRef stg As Integer, ByRef support As MOD_Supports.Support, ByRef sr As StreamReader, ByRef convLD As Double, ByRef resetdisps As Boolean)
+        Dim i As Integer
 
         ' Arrays are sized to slabelements.Count + 1, which equals slabnodes.Count. One
         ' displacement line is read per slab node, in slabnodes order.
@@ -419,6 +428,7 @@ Friend Class FEslab
 
     End Sub
     Overrides Sub import(ByRef stg As Integer, ByRef support As MOD_Supports.Support, ByRef sr As StreamReader)
+        Dim i As Integer
         'import the results from each element
 
         For i = 0 To slabelements.Count - 1

@@ -114,6 +114,7 @@ Friend Class FEstrutMoment
     ''' function returns Nothing.
     ''' </summary>
     Public Overrides Function getNode(ByVal xo As Double, ByVal yo As Double)
+        Dim i As Integer
 
         For i = 0 To slabnodes.Count - 1
             If Math.Round(slabnodes(i).x, 6) = Math.Round(xo, 6) And Math.Round(slabnodes(i).y, 6) = Math.Round(yo, 6) Then
@@ -174,6 +175,7 @@ Friend Class FEstrutMoment
         End If
     End Sub
     Public Overrides Sub addMeshpointOnSlab(ByVal x As Double, ByVal y As Double)
+        Dim i As Integer
         ' Duplicates (to 7 decimals) and the two end points are skipped, because FindAddNodes adds
         ' the ends itself.
         For i = 0 To meshImposedNodes.Count - 1
@@ -197,6 +199,7 @@ Friend Class FEstrutMoment
         meshImposedNodes.Add(New FENode(0, x, y, 3))
     End Sub
     Public Overrides Sub FindAddNodes(ByRef nodeid As Integer, ByRef nodes As List(Of FENode), ByRef walls As List(Of FEwall), ByRef gravitywalls As List(Of FEgravityWall), ByRef heelblocks As List(Of FEgravityWall))
+        Dim i As Integer
         ' Imposed nodes must be sorted by distance from (xo, yo) before numbering. This makes
         ' slabnodes run i-end, interior, j-end, which CreateElements and importDisp depend on.
         SortComNodes()
@@ -247,6 +250,7 @@ Friend Class FEstrutMoment
     ''' altered. The ByRef list is replaced by the copy.
     ''' </summary>
     Sub SortBydistanceWithId(ByRef xo As Double, ByRef yo As Double, ByRef nodelist As List(Of FENode))
+        Dim i As Integer
 
         Dim k As Integer
         Dim outlist As New List(Of FENode)
@@ -277,13 +281,14 @@ Friend Class FEstrutMoment
         nodelist = outlist
     End Sub
     Public Overrides Sub CreateElements(ByRef eleid As Integer)
+        Dim i As Integer
         ' For n slab nodes, n-1 segments give 2(n-1) consecutive ids, beam then truss. With eleid
         ' = 10 and 3 nodes, the ids are 10, 11, 12, 13.
         For i = 0 To slabnodes.Count - 2
 
             ' The beam area is scaled by 10^-4, so axial stiffness comes mainly from the truss on
             ' the same nodes.
-            slabelements.Add(New FEbeam(eleid, slabnodes(i).id, slabnodes(i + 1).id, E, A * 10 ^ -4, I))
+            slabelements.Add(New FEbeam(eleid, slabnodes(i).id, slabnodes(i + 1).id, E, A * 10 ^ -4, Me.I))
             eleid = eleid + 1
             Strutelements.Add(New FETruss(eleid, slabnodes(i).id, slabnodes(i + 1).id, E, A, notension))
             eleid = eleid + 1
@@ -302,6 +307,7 @@ Friend Class FEstrutMoment
         End If
     End Sub
     Public Overrides Sub record(ByVal outputFile As IO.StreamWriter)
+        Dim i As Integer
 
         ' slabelements and Strutelements are indexed together and always have equal counts. import
         ' reads results in this same beam-then-truss order.
@@ -322,6 +328,7 @@ Friend Class FEstrutMoment
 
     End Sub
     Public Overrides Sub deactivateElements(ByVal outputfile As IO.StreamWriter)
+        Dim i As Integer
         For i = 0 To slabelements.Count - 1
             slabelements(i).deactivate(outputfile)
             Strutelements(i).deactivate(outputfile)
@@ -338,6 +345,7 @@ Friend Class FEstrutMoment
 
     End Sub
     Public Overrides Sub activateElements(ByVal outputfile As IO.StreamWriter, ByVal stg As Integer)
+        Dim i As Integer
         ' The same uniform value is written at both ends of every beam. A stage with zero total
         ' load writes nothing.
         If (wloads(stg) + selfweight = 0) = False Then
@@ -375,6 +383,7 @@ Friend Class FEstrutMoment
         End If
     End Sub
     Public Overrides Sub recordStage(ByVal outputFile As IO.StreamWriter, ByVal stg As Integer)
+        Dim i As Integer
 
         ' An inactive stage removes the slab nodes as well as the elements. An active stage
         ' rewrites loads and connections every time.
@@ -390,6 +399,7 @@ Friend Class FEstrutMoment
 
     End Sub
     Public Overrides Sub importDisp(ByRef stg As Integer, ByRef support As MOD_Supports.Support, ByRef sr As IO.StreamReader, ByRef convLD As Double, ByRef resetdisps As Boolean)
+        Dim i As Integer
         Dim split() As String
         ' The result arrays are sized to slabelements.Count + 1, which equals slabnodes.Count.
         support.FEMres(stg).redimOriginalResults(slabelements.Count + 1)
@@ -423,6 +433,7 @@ Friend Class FEstrutMoment
 
     End Sub
     Public Overrides Sub import(ByRef stg As Integer, ByRef support As MOD_Supports.Support, ByRef sr As IO.StreamReader)
+        Dim i As Integer
         Dim split() As String
         For i = 0 To slabelements.Count - 1
             ' First line of each segment is the beam: fields 2 and 3 are shear and moment at node

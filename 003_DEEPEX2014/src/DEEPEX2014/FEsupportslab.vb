@@ -219,7 +219,7 @@ Friend Class FEsupportslab
         Dim i As Integer
         ' n slab nodes give n-1 beams, e.g. ends plus 2 imposed points give 3 beams.
         For i = 0 To slabnodes.Count - 2
-            slabelements.Add(New FEbeam(eleid, slabnodes(i).id, slabnodes(i + 1).id, E, A, I))
+            slabelements.Add(New FEbeam(eleid, slabnodes(i).id, slabnodes(i + 1).id, E, A, Me.I))
             eleid += 1
         Next
     End Sub

@@ -142,6 +142,7 @@ Public Class FEwall
     ''' When no node matches, a message box is shown and Nothing is returned.
     ''' </summary>
     Overrides Function getWallNode(xo, yo)
+        Dim i As Integer
         For i = 0 To wallNodes.Count - 1
             If Math.Round(wallNodes(i).x, 6) = Math.Round(xo, 6) And Math.Round(wallNodes(i).y, 6) = Math.Round(yo, 6) Then
                 Return wallNodes(i)
@@ -203,7 +204,7 @@ Public Class FEwall
     ''' </summary>
     Friend Overrides Sub CreateNodes(ByRef nodeid, ByRef Nodes)
         If HasWallElements Then
-            For i = 0 To ContactLeft.Count - 1
+            For i As Integer = 0 To ContactLeft.Count - 1
                 wallNodes.Add(New FENode(nodeid, ContactLeft(i).x, ContactLeft(i).y, 3))
                 Nodes.add(New FENode(nodeid, ContactLeft(i).x, ContactLeft(i).y, 3))
                 nodeid = nodeid + 1
@@ -214,7 +215,7 @@ Public Class FEwall
                 AddComplementaryNodes(ContactLeft(ContactLeft.Count - 1).x, ywI)
             End If
             SortComNodes()
-            For i = 0 To ComWallNodes.Count - 1
+            For i As Integer = 0 To ComWallNodes.Count - 1
                 wallNodes.Add(New FENode(nodeid, ComWallNodes(i).x, ComWallNodes(i).y, 3))
                 Nodes.add(New FENode(nodeid, ComWallNodes(i).x, ComWallNodes(i).y, 3))
                 nodeid = nodeid + 1
@@ -232,7 +233,7 @@ Public Class FEwall
                 wallelements(i).CreateNodes(nodeid, Nodes, wallNodes, yFbaseWall, yibaseWall)
             Next
         Else
-            For i = 0 To ContactLeft.Count - 1
+            For i As Integer = 0 To ContactLeft.Count - 1
                 wallNodes.Add(New FENode(nodeid, ContactLeft(i).x, ContactLeft(i).y, 3))
                 Nodes.add(New FENode(nodeid, ContactLeft(i).x, ContactLeft(i).y, 3))
                 nodeid = nodeid + 1
@@ -246,7 +247,7 @@ Public Class FEwall
             Dim existinnodes As Boolean
             ' A complementary node that matches an existing node at 7 decimals is not created
             ' again.
-            For i = 0 To ComWallNodes.Count - 1
+            For i As Integer = 0 To ComWallNodes.Count - 1
                 existinnodes = False
                 For j As Integer = 0 To Nodes.Count - 1
                     'check if the node is in the model
@@ -273,7 +274,7 @@ Public Class FEwall
             ' middle node there.
             Me.ContactBaseFootingNodes = getNodesIdLine(xwF - basefootingHalfWidth, ywF, xwF + basefootingHalfWidth, ywF, Nodes)
             SortBydistanceWithId(xwF - basefootingHalfWidth, ywF, ContactBaseFootingNodes)
-            For i = 0 To ContactBaseFootingNodes.Count - 1
+            For i As Integer = 0 To ContactBaseFootingNodes.Count - 1
                 ' The For bound is fixed when the loop starts, and RemoveAt shortens the list, so
                 ' this guard stops the index from running past the end.
                 If i > ContactBaseFootingNodes.Count - 1 Then
@@ -287,7 +288,7 @@ Public Class FEwall
                 End If
             Next
             'add wallfooting Nodes
-            For i = 0 To ContactBaseFootingNodes.Count - 1
+            For i As Integer = 0 To ContactBaseFootingNodes.Count - 1
                 ' Each footing node is a 3-dof copy whose index matches ContactBaseFootingNodes.
                 ' recordinterfaceBaseFooting pairs the two lists by that index.
                 BaseFootingNodes.Add(New FENode(nodeid, ContactBaseFootingNodes(i).x, ContactBaseFootingNodes(i).y, 3))
@@ -297,16 +298,17 @@ Public Class FEwall
         End If
     End Sub
     Friend Overrides Sub CreateElements(ByRef eleid As Integer)
+        Dim i As Integer
         If HasWallElements Then
             ' With wall elements, the beams follow BaseWallNodes, so Elements(i) lies between
             ' BaseWallNodes(i) and BaseWallNodes(i + 1).
             For i = 0 To BaseWallNodes.Count - 2
-                Elements.Add(New FEbeam(eleid, BaseWallNodes(i).id, BaseWallNodes(i + 1).id, E, A, I))
+                Elements.Add(New FEbeam(eleid, BaseWallNodes(i).id, BaseWallNodes(i + 1).id, E, A, Me.I))
                 eleid = eleid + 1
             Next
         Else
             For i = 0 To wallNodes.Count - 2
-                Elements.Add(New FEbeam(eleid, wallNodes(i).id, wallNodes(i + 1).id, E, A, I))
+                Elements.Add(New FEbeam(eleid, wallNodes(i).id, wallNodes(i + 1).id, E, A, Me.I))
                 eleid = eleid + 1
             Next
         End If
@@ -329,6 +331,7 @@ Public Class FEwall
         End If
     End Sub
     Friend Overrides Sub CreateInterfaceElements(ByRef eleid, ByRef DS, ByRef Boring, ByRef mysoils)
+        Dim i As Integer
         'contact elements
         If Not RigidInterface Then
             ' Each contact element spans three consecutive contact nodes and the matching three
@@ -448,6 +451,7 @@ Public Class FEwall
         End If
     End Sub
     Overrides Sub AddComplementaryNodes(x, z)
+        Dim i As Integer
         For i = 0 To ComWallNodes.Count - 1
             If Math.Round(ComWallNodes(i).x, 7) = Math.Round(x, 7) Then
                 If Math.Round(ComWallNodes(i).y, 7) = Math.Round(z, 7) Then
@@ -477,7 +481,7 @@ Public Class FEwall
             newnodes.Add(New FENode(nodelist(i).id, nodelist(i).x, nodelist(i).y, 3))
         Next
 
-        For i = 1 To newnodes.Count - 1
+        For i As Integer = 1 To newnodes.Count - 1
             Dim currentdist As Double = Math.Sqrt((newnodes(i).y - yo) ^ 2 + (newnodes(i).x - xo) ^ 2)
             Dim currentid As Integer = newnodes(i).id
             Dim currentx As Double = newnodes(i).x
@@ -501,19 +505,19 @@ Public Class FEwall
     End Sub
     Friend Overrides Sub record(outputFile)
         If HasWallElements Then
-            For i = 0 To Elements.Count - 1
+            For i As Integer = 0 To Elements.Count - 1
                 Elements(i).record(outputFile)
             Next
             If hasbasefooting Then
-                For i = 0 To BaseFootingElements.Count - 1
+                For i As Integer = 0 To BaseFootingElements.Count - 1
                     BaseFootingElements(i).record(outputFile)
                 Next
             End If
             If Not RigidInterface Then
-                For i = 0 To contactElementsLeft.Count - 1
+                For i As Integer = 0 To contactElementsLeft.Count - 1
                     contactElementsLeft(i).record(outputFile)
                 Next
-                For i = 0 To contactElementsRight.Count - 1
+                For i As Integer = 0 To contactElementsRight.Count - 1
                     contactElementsRight(i).record(outputFile)
                 Next
             End If
@@ -522,19 +526,19 @@ Public Class FEwall
                 wallelements(i).record(outputFile)
             Next
         Else
-            For i = 0 To Elements.Count - 1
+            For i As Integer = 0 To Elements.Count - 1
                 Elements(i).record(outputFile)
             Next
             If hasbasefooting Then
-                For i = 0 To BaseFootingElements.Count - 1
+                For i As Integer = 0 To BaseFootingElements.Count - 1
                     BaseFootingElements(i).record(outputFile)
                 Next
             End If
             If Not RigidInterface Then
-                For i = 0 To contactElementsLeft.Count - 1
+                For i As Integer = 0 To contactElementsLeft.Count - 1
                     contactElementsLeft(i).record(outputFile)
                 Next
-                For i = 0 To contactElementsRight.Count - 1
+                For i As Integer = 0 To contactElementsRight.Count - 1
                     contactElementsRight(i).record(outputFile)
                 Next
             End If
@@ -617,6 +621,7 @@ Public Class FEwall
     ''' have their own routines.
     ''' </summary>
     Friend Overrides Sub deactivateElements(outputfile)
+        Dim i As Integer
         For i = 0 To Elements.Count - 1
             outputfile.WriteLine("EleDeactivate " & Elements(i).eleid)
         Next

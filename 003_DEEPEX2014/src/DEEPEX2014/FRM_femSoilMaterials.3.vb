@@ -231,12 +231,12 @@ Partial Friend Class FRM_femSoilMaterials
         Dim startInfo As New ProcessStartInfo()
 
         ' The folder is joined without a separator, so it must end with a backslash.
-        startInfo.FileName = FEMengineDIR & "FEMengine.exe"
+        startInfo.FileName = (FEMengineDIR & "FEMengine.exe").Replace("\"c, IO.Path.DirectorySeparatorChar) ' as systematicInteractor.RunAnalysis: under Mono a "\" in the path moves the engine's folder
 
         ' The paths are quoted so folders containing spaces reach the engine as single arguments.
         startInfo.Arguments = "SoilTest triaxial " & """" & ModelUrl & """" & " " & """" & PostProcessingUrl & """"
 
-        startInfo.WorkingDirectory = analysisUrl
+        startInfo.WorkingDirectory = analysisUrl.TrimEnd("\"c)
         startInfo.WindowStyle = ProcessWindowStyle.Hidden
 
         Dim engineProcess As Process = Process.Start(startInfo)
@@ -244,7 +244,7 @@ Partial Friend Class FRM_femSoilMaterials
 
         ' This blocks the UI thread until the engine exits.
         engineProcess.WaitForExit()
-        Dim ExitCode As Integer = engineProcess.ExitCode
+        Dim ExitCode As Integer = engineProcess.ExitCode << 24 >> 24 ' the engine's code, read back as the signed byte a process status is on Linux
 
         Trixialresults = New FEMtriaxialResults()
         ' The engine writes its results to OUTtriaxial.txt in the model folder.

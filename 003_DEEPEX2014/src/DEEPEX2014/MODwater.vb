@@ -58,13 +58,17 @@ Partial Public Module MODwater
             ST(MyStageNumber).Water.TransientSurfaceIsCalculated = False
             ST(MyStageNumber).Water.TransientSurface = New SurfaceLine
             ' Type was just set to 0, so this always runs. Zexc becomes the lower of 90 and the
-            ' lowest right surface point, e.g. right points 100, 85, 88 give 85.
+            ' lowest right surface point, e.g. right points 100, 85, 88 give 85, and Z the lower of
+            ' 90 and the lowest left surface point, so the water starts at or below the ground.
             If ST(MyStageNumber).Water.Type = 0 Then
                 ' My_num_Stages is reused here as the upper bound of this stage's right surface
                 ' points.
                 My_num_Stages = ST(MyStageNumber).SurfaceR.GetUpperBound(0)
                 For JJ = 0 To My_num_Stages
                     ST(MyStageNumber).Water.Zexc = Math.Min(ST(MyStageNumber).Water.Zexc, ST(MyStageNumber).SurfaceR(JJ).Y)
+                Next
+                For JJ = 0 To ST(MyStageNumber).SurfaceL.GetUpperBound(0)
+                    ST(MyStageNumber).Water.Z = Math.Min(ST(MyStageNumber).Water.Z, ST(MyStageNumber).SurfaceL(JJ).Y)
                 Next
             End If
             ST(MyStageNumber).Water.CustomSurface = New SurfaceLine

@@ -191,7 +191,12 @@ Partial Class systematicFEMmodel3D
         Else
             If continueAnalysis = True Then
                 Dim startStage As Integer = 0
+                ' The first stage not calculated: RunFromStage gets its index, as in the 2D model.
                 For i As Integer = 0 To Nstages
+                    If IsCalculated(i) = False Then
+                        startStage = i + 1
+                        Exit For
+                    End If
                 Next
                 PsiStartInfo.Arguments = """" & inputfile & """ """ & resultsfolder & """ " & n1 & " " & n2 & " RunFromStage " & startStage - 1
             Else

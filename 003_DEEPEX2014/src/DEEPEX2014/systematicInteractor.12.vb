@@ -317,8 +317,10 @@ Partial Friend Class systematicInteractor
         femProcess.WaitForExit()
         Dim errcode As Integer = femProcess.ExitCode << 24 >> 24 ' the engine's code, read back as the signed byte a process status is on Linux (its -1 arrives as 255)
         ' An exit code of -1 marks every stage of every wall as calculated with results. Any other
-        ' code n marks stages 0 to n-2 as calculated and stage n-1 as not calculated, yet
-        ' FEM_ResultsAvailable is still set True for stage n-1.
+        ' code n is the engine's stage that failed (its stage 0 is the greenfield, its stage n this
+        ' section's stage n-1): stages 0 to n-2 are calculated, stage n-1 is not, yet
+        ' FEM_ResultsAvailable is still set True for it (the engine writes its results); a failed
+        ' greenfield (0) leaves every stage not calculated.
         If errcode = -1 Then
             For iw As Integer = 0 To DS.GetNumberOfWalls
                 For istage As Integer = 0 To DS.GetNumberOfStages
@@ -329,14 +331,11 @@ Partial Friend Class systematicInteractor
             Next
         Else
             For iw As Integer = 0 To DS.GetNumberOfWalls
-                For istage As Integer = 0 To errcode - 2
-                    DS.Staging.Item(iw).S(istage).FEM_IsCalculated = True
+                For istage As Integer = 0 To DS.GetNumberOfStages
+                    DS.Staging.Item(iw).S(istage).FEM_IsCalculated = istage <= errcode - 2
                     DS.Staging.Item(iw).S(istage).IsCalculated = DS.Staging.Item(iw).S(istage).FEM_IsCalculated
-                    DS.Staging.Item(iw).S(istage).FEM_ResultsAvailable = True
+                    DS.Staging.Item(iw).S(istage).FEM_ResultsAvailable = istage <= errcode - 1
                 Next
-                DS.Staging.Item(iw).S(errcode - 1).FEM_IsCalculated = False
-                DS.Staging.Item(iw).S(errcode - 1).IsCalculated = False
-                DS.Staging.Item(iw).S(errcode - 1).FEM_ResultsAvailable = True
             Next
         End If
     End Sub
