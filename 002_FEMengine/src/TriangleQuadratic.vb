@@ -182,6 +182,26 @@ Public Class TriangleQuadratic
         Next
         Return c
     End Function
+    ''' <summary>
+    ''' Darcy's discharge q = -K grad h at the three points, in the stresses' order: the element
+    ''' number, then qx qy of each point. Hg holds the heads by node.
+    ''' </summary>
+    Public Overrides Sub GetspecificQ(ByRef Hg() As Double, outputfile As System.IO.StreamWriter, ByVal i As Integer)
+        If Not isElementOnFlow Then
+            outputfile.WriteLine((i + 1) & " deactivate")
+            Return
+        End If
+        Dim line As String = CStr(i + 1)
+        For g = 0 To 2
+            Dim hx As Double = 0, hy As Double = 0
+            For k = 0 To 5
+                hx += dNx(g, k) * Hg(nodesId(k) - 1)
+                hy += dNy(g, k) * Hg(nodesId(k) - 1)
+            Next
+            line &= " " & -Kx * hx & " " & -Ky * hy
+        Next
+        outputfile.WriteLine(line)
+    End Sub
 #End Region
 
 #Region "results"

@@ -30,7 +30,8 @@ Public Class FlowAndRestartTests
     End Function
 
     ''' Soil column 1 m x 2 m of two six-node triangles, head 10 at the bottom and 14 at the top:
-    ''' with one permeability the head is linear in y, H = 10 + 2 y, so 12 at mid-height (nodes 6, 7, 9).
+    ''' with one permeability the head is linear in y, H = 10 + 2 y, so 12 at mid-height (nodes 6, 7, 9),
+    ''' and Darcy's discharge at every point of both triangles is q = -k grad h = (0, -1e-5 x 2).
     <Fact>
     Public Sub FlowOnlyColumnGivesLinearHead()
         Dim results As String = NewDir()
@@ -41,6 +42,10 @@ Public Class FlowAndRestartTests
         Dim y() As Double = {0, 0, 2, 2, 0, 1, 1, 2, 1}
         For i = 0 To 8
             Assert.Equal(10 + 2 * y(i), h(i), 9)
+        Next
+        For Each l In File.ReadAllLines(Path.Combine(results, "OUTdischarge0.txt"))
+            Dim q() As Double = l.Split({" "c}, StringSplitOptions.RemoveEmptyEntries).Skip(1).Select(Function(w) CDbl(w)).ToArray()
+            Assert.Equal({0, -0.00002, 0, -0.00002, 0, -0.00002}, q.Select(Function(v) Math.Round(v, 12)).ToArray())
         Next
     End Sub
 
