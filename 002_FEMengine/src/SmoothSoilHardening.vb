@@ -1616,7 +1616,7 @@ Public Class SmoothSoilHardening
         jj = 0
         s1tr = sp(ii)
         s3tr = sp(jj)
-        For k = 1 To 2
+        For k As Integer = 1 To 2
             If sp(k) >= s1tr Then
                 ii = k
                 s1tr = sp(ii)
@@ -1690,7 +1690,7 @@ Public Class SmoothSoilHardening
         ' 1/(sp(k) + temp) equals plus or minus 1/qamp, giving the xx, yy, xy eigenprojection
         ' components. For sx = 100 and sy = sxy = 0, k = 0 gives (1, 0, 0) and k = 1 gives (0, 1,
         ' 0).
-        For k = 0 To 1
+        For k As Integer = 0 To 1
             temp = sp(k) - p1
             bigin = 1.0 / (sp(k) + temp)
             eigproj(0, k) = bigin * (sx + temp)

@@ -149,7 +149,7 @@ Public Class beam3D
             Dim Ke As DenseMatrix = DenseMatrix.Create(11, 11, 0)
             calculateStiffnessElastic(Ke)
             For i = 0 To 11
-                For j = 0 To 11
+                For j As Integer = 0 To 11
                     C(i, j) += rayleigh_Stiff * Ke(i, j)
                 Next
             Next
@@ -159,7 +159,7 @@ Public Class beam3D
             ' Rayleigh Mass Proportional Constant > zero
             ' Calculate element (local) linear mass matrix for Rayleigh Mass Proportional part
             For i = 0 To 11
-                For j = 0 To 11
+                For j As Integer = 0 To 11
                     C(i, j) += rayleigh_Mass * M(i, j)
                 Next
             Next
@@ -447,7 +447,7 @@ Public Class beam3D
             ' More than 12 values make the matrix index go out of range. Fewer values leave the
             ' remaining entries as they were. CDbl parses with the current culture, matching how
             ' the values were written.
-            For j = 1 To istr.GetUpperBound(0)
+            For j As Integer = 1 To istr.GetUpperBound(0)
                 Fi(j - 1, 0) = CDbl(istr(j))
                 ' Fitemp is also set so that an update() before the next force calculation keeps
                 ' the restored forces.

@@ -20,6 +20,25 @@ Public Class SoilTestTests
         Assert.Equal(rows(30)(2), rows(39)(2), 9)
     End Sub
 
+    ''' The hardening laws part 003 writes for hardening soils (E50ref 20000, Eurref 60000, m 0.5, pref 100,
+    ''' nu 0.3, c = 10, phi = 30, psi = 0, Rf 0.9), drained triaxial from 100 kPa: the deviator hardens up
+    ''' to the Mohr-Coulomb failure q = 200 + 34.641 = 234.641 (the Matsuoka-Nakai surface meets
+    ''' Mohr-Coulomb in triaxial compression) and stays there.
+    <Theory>
+    <InlineData("HardeningSmoothOpt")>
+    <InlineData("HardeningMatsuokaOpt")>
+    Public Sub HardeningTriaxialReachesMohrCoulombFailureDeviator(law As String)
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "femsoil_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        File.WriteAllLines(Path.Combine(dir, "soiltest.txt"), {law & " 1 20000 20000 60000 0.5 100 0.3 10 30 0 0.9 drained", "triaxial pr 100 de1 0.002 N 40"})
+        Dim st As New AutoSoiltest
+        st.readAndRun(dir)
+        Dim rows = File.ReadAllLines(Path.Combine(dir, "OUTtriaxial.txt")).Select(Function(l) l.Split(" "c).Select(Function(w) CDbl(w)).ToArray()).ToArray()
+        Assert.Equal(40, rows.Length)
+        Assert.True(rows(0)(1) < -40 AndAlso rows(9)(1) < rows(0)(1))
+        Assert.Equal(-234.641, rows(39)(1), 1)
+    End Sub
+
     ''' The window's DM04 triaxial example (Main.ExampleDM04): a drained triaxial test on loose sand from 100 kPa.
     ''' The deviator rises while the sample contracts, up to the critical state: q = M p (M = 1.25,
     ''' p = 100 + q/3) and the void ratio on the critical line ec = 0.934 - 0.019 (p/pat)^0.7.
