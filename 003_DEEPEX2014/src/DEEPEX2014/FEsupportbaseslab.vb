@@ -61,6 +61,7 @@ Friend Class FEsupportbaseslab
     ''' Nothing is returned.
     ''' </summary>
     Public Overrides Function getNode(xo, yo)
+        Dim i As Integer
         Dim nd
         For i = 0 To slabnodes.Count - 1
             If Math.Round(slabnodes(i).x, 6) = Math.Round(xo, 6) And Math.Round(slabnodes(i).y, 6) = Math.Round(yo, 6) Then nd = slabnodes(i) : Exit For
@@ -91,6 +92,7 @@ Friend Class FEsupportbaseslab
     ''' Collects the active segments whose two end points both lie on the slab line.
     ''' </summary>
     Public Overrides Sub add_Field(ByRef mesh As meshGMSH, lsoil As Double)
+        Dim i As Integer
         Dim segmentids As New List(Of Integer)
         For i = 0 To mesh.segments.Count - 1
             If mesh.segments(i).Active = True Then
@@ -112,6 +114,7 @@ Friend Class FEsupportbaseslab
     ''' ends are always created in CreateNodes.
     ''' </summary>
     Public Overrides Sub addMeshpoint(x As Double, y As Double)
+        Dim i As Integer
         For i = 0 To meshImposedNodes.Count - 1
             If Math.Round(x, 7) = Math.Round(meshImposedNodes(i).x, 7) Then
                 If Math.Round(y, 7) = Math.Round(meshImposedNodes(i).y, 7) Then Exit Sub
@@ -137,6 +140,7 @@ Friend Class FEsupportbaseslab
     ''' rely on this.
     ''' </summary>
     Public Overrides Sub CreateNodes(ByRef nodeid As Integer, ByRef Nodes As List(Of FENode))
+        Dim i As Integer
         SortComNodes()
 
         slabnodes.Add(New FENode(nodeid, xo, yo, 3)) : nodeid += 1
@@ -161,6 +165,7 @@ Friend Class FEsupportbaseslab
     ''' original nodes.
     ''' </summary>
     Public Function getNodesIdLine(ByRef x1 As Double, ByRef y1 As Double, ByRef x2 As Double, ByRef y2 As Double, ByRef nodes As List(Of FENode))
+        Dim i As Integer
         Dim nodeline As New List(Of FENode)
         Dim xmax, xmin, ymax, ymin As Double
         xmax = Math.Max(x1, x2)
@@ -207,6 +212,7 @@ Friend Class FEsupportbaseslab
     ''' is replaced by new nodes that carry only id, x and y, with ndofs set to 3.
     ''' </summary>
     Public Sub SortBydistanceWithId(ByRef xo As Double, ByRef yo As Double, ByRef nodelist As List(Of FENode))
+        Dim i As Integer
         Dim sortedNodes As New List(Of FENode)
         For i = 0 To nodelist.Count - 1 : sortedNodes.Add(New FENode(nodelist(i).id, nodelist(i).x, nodelist(i).y, 3)) : Next
         For i = 1 To sortedNodes.Count - 1
@@ -230,13 +236,15 @@ Friend Class FEsupportbaseslab
     End Sub
 
     Public Overrides Sub CreateElements(ByRef eleid As Integer)
+        Dim i As Integer
         For i = 0 To slabnodes.Count - 2
-            slabelements.Add(New FEbeam(eleid, slabnodes(i).id, slabnodes(i + 1).id, E, A, I))
+            slabelements.Add(New FEbeam(eleid, slabnodes(i).id, slabnodes(i + 1).id, E, A, Me.I))
             eleid = eleid + 1
         Next
     End Sub
 
     Public Overrides Sub createRigidcConnections(Supports As List(Of FE_Support), Supportelements As List(Of FE_support_element))
+        Dim i As Integer
 
         ' If either tag is empty, no connection node ids are looked up.
         If connectiontag1 = "" Or connectiontag2 = "" Then Exit Sub
@@ -257,16 +265,19 @@ Friend Class FEsupportbaseslab
         Next
     End Sub
     Public Overrides Sub record(outputFile)
+        Dim i As Integer
         For i = 0 To slabelements.Count - 1
             slabelements(i).record(outputFile)
         Next
     End Sub
     Public Sub deactivateElements(outputfile)
+        Dim i As Integer
         For i = 0 To slabelements.Count - 1
             slabelements(i).deactivate(outputfile)
         Next
     End Sub
     Public Sub activateElements(outputfile As System.IO.StreamWriter, stg As Integer)
+        Dim i As Integer
         If wloads(stg) + selfweight <> 0 Then
             For i = 0 To slabelements.Count - 1
                 ' A uniform load is written as a trapezoid with equal end values. Stages with zero
@@ -308,6 +319,7 @@ Friend Class FEsupportbaseslab
         End If
     End Sub
     Public Sub deactivatenodes(outputfile)
+        Dim i As Integer
         For i = 0 To slabnodes.Count - 1
             outputfile.WriteLine("NodeDeactivate " & slabnodes(i).id)
         Next
