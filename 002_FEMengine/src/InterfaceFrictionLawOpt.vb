@@ -2,9 +2,10 @@
 ''' Coulomb friction law of the zero-thickness interface, with penalty stiffnesses. Index 0 is the
 ''' tangential component and index 1 the normal one, as in zerothickInterface; a positive normal
 ''' jump opens the joint and a positive normal traction is tension. The strength is
-''' |ts| &lt;= c - tn tan(phi), dilation follows psi, and the joint carries no tension. phi and psi
-''' are given in degrees, as the element line of elements.txt holds them. Trial results go to the
-''' Temp fields; update() commits them.
+''' |ts| &lt;= c - tn tan(phi), and the joint carries no tension. phi and psi are given in degrees,
+''' as the element line of elements.txt holds them; psi is the angle part 003 writes after phi (its
+''' krinf, the same angle as phi for every soil, 10 degrees for undrained clays), not a dilation:
+''' slip does not dilate. Trial results go to the Temp fields; update() commits them.
 ''' </summary>
 Public Class InterfaceFrictionLawOpt
     Dim phi, psi, c, Ds, Dn As Double
@@ -22,7 +23,7 @@ Public Class InterfaceFrictionLawOpt
         Me.Dn = Dn
         Me.elasticOnly = elasticOnly
         tanphi = Math.Tan(Me.phi * Math.PI / 180)
-        tanpsi = Math.Tan(Me.psi * Math.PI / 180)
+        tanpsi = 0.0 ' no dilation (see above)
     End Sub
 
     Public Function copyMe() As InterfaceFrictionLawOpt
