@@ -47,11 +47,22 @@ Public Class FEM2DAnalysisTests
         ' to it before PerformFEM: the model bottom below the wall tip, the wall results, the walls
         ' active by stage, the support results, the wall's elevations and result arrays.
         DS.UseFE = True
-        ' The soils held elastic by a cohesion (and undrained strength) far above their stresses:
-        ' the engine's frictional laws don't converge in the greenfield stage yet.
+        ' A second stage, as the Add stage command makes it, digs the right side 10 ft down; the
+        ' water stands 20 ft down, the wall is in from the first stage. The soils: a stiff clay,
+        ' c = 200 psf (about 10 kPa), phi = 28.
         For Each s In Project3D.Soils
-            s.c = 100000000.0
-            s.Su = 100000000.0
+            s.c = 200
+            s.FR = 28
+        Next
+        DS.AddStage(Project3D, "")
+        DS.Nstages = DS.GetNumberOfStages()
+        For k = 0 To DS.Staging(0).S(1).SurfaceR.GetUpperBound(0)
+            DS.Staging(0).S(1).SurfaceR(k).Y = -10
+        Next
+        For Each st In DS.Staging(0).S
+            st.BaseWallIsActive = True
+            st.Water.Z = -20
+            st.Water.Zexc = -20
         Next
         DS.ExamineWallBottomAndModelDimensions(Project3D)
         DS.PassWallInstanceToResultsAllWalls(Project3D)
@@ -66,5 +77,13 @@ Public Class FEM2DAnalysisTests
         ' with results.
         Assert.All(DS.Staging(0).S, Sub(s) Assert.True(s.FEM_IsCalculated AndAlso s.FEM_ResultsAvailable))
         Assert.True(DS.IsCalculated)
+        ' Two stages solved after the greenfield, and read back: the cut stage moves the wall toward
+        ' the dug (right) side, its top more than its lower part, and bends it more than the uncut
+        ' stage.
+        Assert.Equal(2, DS.Staging(0).S.Count)
+        Dim dx = DS.Staging(0).Wres.dx, M = DS.Staging(0).Wres.RES.M
+        Assert.True(dx(0, 1) > 0 AndAlso dx(0, 1) > dx(20, 1) AndAlso dx(20, 1) > 0, "wall dx " & dx(0, 1) & " " & dx(20, 1))
+        Dim maxM = Function(stg As Integer) Enumerable.Range(0, M.GetLength(0)).Max(Function(k) Math.Abs(M(k, stg)))
+        Assert.True(maxM(1) > maxM(0) AndAlso maxM(1) > 0.1, "moments " & maxM(0) & " " & maxM(1))
     End Sub
 End Class
