@@ -80,6 +80,17 @@ Module MainWindowRun
                               String.Join(",", Groups.Select(Function(g) g.Text & ":" & g.Width)),
                               Groups.Select(Function(g) g.Right).DefaultIfEmpty(0).Max(), Area.Width)
         Next
+        ' the start's default project (TXTdata\Default.QUAY, the quay-wall edition's), calculated as
+        ' Calc All calculates a design section: every stage, and the wall's overturning factor
+        Dim DS = MOD_3D_Project.Project3D.DesignSections(0)
+        Try
+            MOD_DeepCalculator.DeepCalculator.CalculateALLnew(MOD_3D_Project.Project3D, Nothing, DS, Nothing, Nothing, 0, Nothing, 0, Nothing, False, False, False)
+            Dim Stages = Enumerable.Range(0, DS.GetNumberOfStages() + 1).Select(Function(i) DS.Staging(0).S(i)).ToList()
+            Console.WriteLine("DEFAULTPROJECT rtwall={0} stages={1} calculated={2} toefsrot={3}", DS.Staging(0).MyWall.UseRT_Wall,
+                              Stages.Count, Stages.Where(Function(S) S.IsCalculated).Count(), Stages.Last().ToeFSrot)
+        Catch ex As Exception
+            Console.WriteLine("DEFAULTPROJECT failed " & ex.ToString().Replace(vbLf, " "))
+        End Try
         AddHandler W.FormClosed, Sub() Console.WriteLine("MAINWINDOW closed")
         ' Closing asks whether to save the project, in a message box that runs inside this tick: the
         ' answer is posted to the window's thread.

@@ -41,6 +41,12 @@ Public Class MainWindowTests
                 Assert.True(F(3) = "cut=0", T)
                 Assert.DoesNotContain("RibbonTabPage", F(0))
             Next
+            ' the start's default quay wall is calculated through every stage
+            Dim Def = Output.Result.Split({vbLf}, StringSplitOptions.None).First(Function(L) L.StartsWith("DEFAULTPROJECT")).Trim()
+            Dim D = Def.Split(" "c).Skip(1).Where(Function(S) S.Contains("=")).ToDictionary(Function(S) S.Split("="c)(0), Function(S) S.Split("="c)(1))
+            Assert.True(D.ContainsKey("rtwall") AndAlso D("rtwall") = "True", Def)
+            Assert.Equal(D("stages"), D("calculated"))
+            Assert.True(CDbl(D("toefsrot")) > 0, Def)
             Assert.Contains("MAINWINDOW closed", Output.Result)
             Assert.Equal(0, P.ExitCode)
         End Using
