@@ -238,11 +238,10 @@ Partial Module MOD_DeepCalculator
                         End If
                     End If
 
+                    ' A surface field surcharge acts through the vertical stresses only; any other
+                    ' surcharge goes on to its lateral pressure below.
+                    Exit Sub
                 End If
-                ' This exits for every surcharge while AddFieldSurchargesAsVerticalToWallB is on,
-                ' so a surcharge that is not a surface field surcharge gets neither vertical nor
-                ' lateral load here.
-                Exit Sub
             End If
 
 
@@ -344,15 +343,15 @@ Partial Module MOD_DeepCalculator
                         ' ELS1 is evaluated twice per node, once with each end's Poisson ratio, so
                         ' QpresI and QpresJ can differ at the same elevation.
                         ELS1 = SH_StripLoad(MyS, MyN, Dpoint, POISSON, OnSurface, MyST, MyWinst, DS, UseRigidityEquations, CritElv, P3)
-                        ' ELS1 scales the left magnitude QV, e.g. QV=10, ELS1=0.3, LF=1.2, m=1
-                        ' gives dPI=3.6.
-                        dPI = QV * ELS1 * LoadFactor * LoadFactorElastic
+                        ' ELS1 is the pressure of the strip's own intensities (as for
+                        ' Calculate_SH_StripLoads_AtPoint), e.g. ELS1=3, LF=1.2, m=1 gives dPI=3.6.
+                        dPI = ELS1 * LoadFactor * LoadFactorElastic
 
                         POISSON = MyW.nPoissonJ(b)
 
                         ELS1 = SH_StripLoad(MyS, MyN, Dpoint, POISSON, OnSurface, MyST, MyWinst, DS, UseRigidityEquations, CritElv, P3)
 
-                        dPJ = QV * ELS1 * LoadFactor * LoadFactorElastic
+                        dPJ = ELS1 * LoadFactor * LoadFactorElastic
                         ' The report keeps the largest absolute node load and its elevation, so a
                         ' negative peak is shown as a positive value.
                         If Math.Max(Math.Abs(dPJ), Math.Abs(dPI)) > MaxLoad Then
