@@ -67,4 +67,47 @@ Public Class ConventionalAnalysisTests
         Dim hand = 3.0 * 0.746 / 0.467 * Math.Cos(15 * Math.PI / 180)
         Assert.InRange(R.SpRI(j).Sp(0) / R.SvR(j, 0), hand * 0.999, hand * 1.001)
     End Sub
+    <Fact>
+    Public Sub SlurryTrenchPanelHoldsAboveTheWaterTable()
+        ' File > New's project (ft, kips; sand phi 30, 120 pcf, K0 0.5) with the water 10 ft below the
+        ' trench top; the trench dialog's new case (50 ft deep, slurry 70 pcf 2 ft down, panel 18 ft,
+        ' 2 ft steps), analysed as BTN_AnalyzeTrench does
+        Dim start As New FormHandlersTests()
+        Dim DS = Project3D.DesignSections(0)
+        DS.Staging(0).S(0).Water.Z = -10
+        ReDim MOD_SlurryTrench.SLcomb(0)
+        MOD_SlurryTrench.SLcomb(0) = New MOD_SlurryTrench.SlurryCombination
+        MOD_SlurryTrench.SLcomb(0).ResetSlurryCombination(MOD_SlurryTrench.SLcomb(0), DS, 0, 0, Project3D)
+        Dim closer = FormHandlersTests.CloseMessageBoxes()
+        Try
+            Call New MOD_SlurryTrench.SlurryCombination().AnalyzeTrenchStabilityT(MOD_SlurryTrench.SLcomb, Project3D.DesignSections, Project3D)
+        Finally
+            closer.Dispose()
+        End Try
+        Dim SL = MOD_SlurryTrench.SLcomb(0)
+        Assert.True(SL.SLcombIsCalculated)
+        For i = 1 To SL.nD
+            Assert.True(SL.FSpanel(i) > 0, "FS at " & SL.EL(i))
+        Next
+        ' by hand at 20 ft, on the critical plane 30 degrees from the vertical (kips, ft)
+        Dim k = Array.IndexOf(SL.EL, -20.0)
+        Assert.Equal(30, SL.ThetaPanel(k))
+        Dim t = Math.Tan(Math.PI / 6), H = 20.0, L = 18.0
+        Dim W = L * 0.12 * H * H * t / 2
+        Dim Pub = (H - 10) ^ 2 * 0.0624 / 2 / Math.Cos(Math.PI / 6) * L
+        Dim slurry = 0.07 * (H - 2) ^ 2 / 2 * L
+        Dim dx = Pub * Math.Cos(Math.PI / 6) - slurry
+        Dim Qn = (W - Pub / 2 - dx / t) / (0.5 + Math.Cos(Math.PI / 6) / t)
+        Dim Pline = (dx + Qn * Math.Cos(Math.PI / 6)) / 0.5
+        ' side friction: K0 sigma'v (capped at its value 16 ft down, the panel length less 2 ft) on
+        ' each 2 ft strip of the wedge's side, times tan phi
+        Dim sides = 0.0
+        For z = 2 To 20 Step 2
+            Dim sv = Math.Min(0.12 * z - 0.0624 * Math.Max(z - 10, 0), 0.12 * 16 - 0.0624 * 6)
+            sides += 0.5 * sv * ((H - z + 2) + (H - z)) * t / 2 * 2 * t
+        Next
+        Dim hand = (2 * sides + Qn * t) / Pline
+        Assert.InRange(hand, 1.69, 1.70)
+        Assert.InRange(SL.FSpanel(k), hand * 0.999, hand * 1.001)
+    End Sub
 End Class
