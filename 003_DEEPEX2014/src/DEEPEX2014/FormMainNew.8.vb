@@ -1648,6 +1648,40 @@ Jump1:
 
                     End If
                 End If
+            ElseIf DeepCommandManager.IsActive("PushAddSupportElementPile") Then
+                ' The pile's top point, then its bottom point in the soil; a top on a support
+                ' connects the pile to it, elsewhere the pile stands free.
+                s = MTXT_Command.Text
+                Sf = " "
+                Recogned = TEXT_ToCoordinates(s, xClick, zClick, Degrees, Sf, False, True)
+                If Recogned Then
+                    Xcur = xClick
+                    Zcur = zClick
+                    ClickIs = ClickIs + 1
+                    If (ClickIs = 1) Then
+                        PointSelectX(1) = Xcur
+                        PointSelectY(1) = Zcur
+                        GoTo Jumps
+                    ElseIf (ClickIs >= 2) Then
+                        Dim PileDS As MOD_DesignSectionClass.DesignSection = MOD_3D_Project.Project3D.DesignSections(d)
+                        Dim PileTags As New List(Of String)
+                        Dim iSup As Integer = MOD_DetectItems.DetectSupport(PileDS, PileDS.GlobalXY, PointSelectX(1), PointSelectY(1), MOD_3D_Project.Project3D)
+                        If iSup >= 0 Then PileTags.Add(PileDS.Supports(iSup).Tag) Else PileTags.Add("")
+                        ' the pile takes the project's first non-helical section, as the gravity wall's piles do
+                        If MOD_3D_Project.Project3D.NonHelicalSections.Count = 0 Then SetDefaultNonHelicalSections(MOD_3D_Project.Project3D.NonHelicalSections, MOD_3D_Project.Project3D.GeneralInfo)
+                        Try
+                            MOD_DeepCommandCenter.DeepCommandCenter.AddSupportElementPile(MOD_3D_Project.Project3D, PileDS.SupportElements, {PointSelectX(1), Xcur}, {PointSelectY(1), Zcur}, S_i, PileDS, PileTags, True)
+                        Catch ex2 As Exception
+                        End Try
+                        ClickIs = 0
+                        UseRecalculate = True
+                        DeepCommandManager.ResetAllCommand()
+                        DrawRoutines123()
+                        UpdateTreeAll = True
+                        UpdateTreeItem = 0
+                        UpdateGenTreeNow = True
+                    End If
+                End If
             ElseIf DeepCommandManager.IsActive("PushAddSlab") Then
 
 
