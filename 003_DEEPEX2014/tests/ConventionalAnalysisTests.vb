@@ -1,0 +1,113 @@
+Imports DEEPEX2014
+
+''' <summary>
+''' The conventional (limit-equilibrium) analysis of File > New's project as Calc All runs it
+''' (DeepCalculator.CalculateALLnew), with the wall installed in the first stage and the loads and
+''' methods a user picks; checked against the hand formulas.
+''' </summary>
+Public Class ConventionalAnalysisTests
+
+    ''' <summary>The program's start (as the main window's), a new project, the wall active in stage 0.</summary>
+    Private Shared Function NewSection() As DesignSection
+        Dim start As New FormHandlersTests()
+        LoadType.ResetLoadTypeDescriptions(LoadType.LoadType_Describe)
+        LoadKpLineValues(LineOfTextButteeKp)
+        Dim DS = Project3D.DesignSections(0)
+        DS.UseConventional = True
+        DS.Staging(0).S(0).BaseWallIsActive = True
+        Return DS
+    End Function
+
+    Private Shared Sub CalcAll(DS As DesignSection)
+        Dim closer = FormHandlersTests.CloseMessageBoxes()
+        Try
+            DeepCalculator.CalculateALLnew(Project3D, Nothing, DS, Nothing, Nothing, 0, Nothing, 0, Nothing, False, False, False)
+        Finally
+            closer.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub StripSurchargeBehindTheWallPushesOnIt()
+        Dim DS = NewSection()
+        Dim W = DS.Staging(0).MyWall
+        Dim top = DS.Staging(0).S(0).SurfaceL(0).Y
+        ' a strip of q = 15 from 1 to 7 behind the wall, as the wizard places it
+        DeepCommandCenter.AddNewSurfaceSurcharge(DS.Surcharges, W.X - 7, top, W.X - 1, top, 15.0, 0.0, DS, 0)
+        CalcAll(DS)
+        Dim R = DS.Staging(0).Wres
+        Dim i = Array.IndexOf(R.RES.EL, top - 3)
+        Assert.True(i > 0)
+        ' flexible wall, 3 below the surface: q/pi (beta - sin beta cos 2 alpha)
+        Dim a1 = Math.Atan(1 / 3.0), a2 = Math.Atan(7 / 3.0)
+        Dim beta = a2 - a1, alpha = (a1 + a2) / 2
+        Dim hand = 15 / Math.PI * (beta - Math.Sin(beta) * Math.Cos(2 * alpha))
+        Assert.InRange(hand, 3.73, 3.74)
+        Assert.InRange(R.QpresI(i, 0), hand * 0.99, hand * 1.01)
+        Assert.InRange(R.QpresJ(i, 0), hand * 0.99, hand * 1.01)
+    End Sub
+
+    <Fact>
+    Public Sub CaquotKeriselTableGivesThePassiveCoefficient()
+        ' File > New's stages take Kp from the Caquot-Kerisel table (TXTdata\TABBUTEE_Table.TXT);
+        ' the user switches wall friction on (as the ribbon's Caquot item does) at half the soil's
+        ' friction angle: phi 30, delta/phi 0.5
+        Dim DS = NewSection()
+        Assert.Equal(1, DS.Staging(0).S(0).RESIST_KP_EQUATION_DFR)
+        DeepCommandCenters.Update_Calc_CommandNewDS(DS, 0, 12, True, 0, True, False, 0, 0)
+        Dim W = DS.Staging(0).MyWall
+        W.DFrictionType = 1
+        W.DFRP = 50
+        CalcAll(DS)
+        Dim R = DS.Staging(0).Wres
+        Dim j = R.Nd \ 2
+        Assert.Equal(30.0, R.SpRI(j).Fr(0) * 180 / Math.PI, 6)
+        ' NAVFAC DM-7.02 Fig. 7: Kp(delta = phi) = Rankine Kp / R(0), times R(0.5); 0.746 and
+        ' 0.467 for phi 30; its horizontal part, times cos 15
+        Dim hand = 3.0 * 0.746 / 0.467 * Math.Cos(15 * Math.PI / 180)
+        Assert.InRange(R.SpRI(j).Sp(0) / R.SvR(j, 0), hand * 0.999, hand * 1.001)
+    End Sub
+    <Fact>
+    Public Sub SlurryTrenchPanelHoldsAboveTheWaterTable()
+        ' File > New's project (ft, kips; sand phi 30, 120 pcf, K0 0.5) with the water 10 ft below the
+        ' trench top; the trench dialog's new case (50 ft deep, slurry 70 pcf 2 ft down, panel 18 ft,
+        ' 2 ft steps), analysed as BTN_AnalyzeTrench does
+        Dim start As New FormHandlersTests()
+        Dim DS = Project3D.DesignSections(0)
+        DS.Staging(0).S(0).Water.Z = -10
+        ReDim MOD_SlurryTrench.SLcomb(0)
+        MOD_SlurryTrench.SLcomb(0) = New MOD_SlurryTrench.SlurryCombination
+        MOD_SlurryTrench.SLcomb(0).ResetSlurryCombination(MOD_SlurryTrench.SLcomb(0), DS, 0, 0, Project3D)
+        Dim closer = FormHandlersTests.CloseMessageBoxes()
+        Try
+            Call New MOD_SlurryTrench.SlurryCombination().AnalyzeTrenchStabilityT(MOD_SlurryTrench.SLcomb, Project3D.DesignSections, Project3D)
+        Finally
+            closer.Dispose()
+        End Try
+        Dim SL = MOD_SlurryTrench.SLcomb(0)
+        Assert.True(SL.SLcombIsCalculated)
+        For i = 1 To SL.nD
+            Assert.True(SL.FSpanel(i) > 0, "FS at " & SL.EL(i))
+        Next
+        ' by hand at 20 ft, on the critical plane 30 degrees from the vertical (kips, ft)
+        Dim k = Array.IndexOf(SL.EL, -20.0)
+        Assert.Equal(30, SL.ThetaPanel(k))
+        Dim t = Math.Tan(Math.PI / 6), H = 20.0, L = 18.0
+        Dim W = L * 0.12 * H * H * t / 2
+        Dim Pub = (H - 10) ^ 2 * 0.0624 / 2 / Math.Cos(Math.PI / 6) * L
+        Dim slurry = 0.07 * (H - 2) ^ 2 / 2 * L
+        Dim dx = Pub * Math.Cos(Math.PI / 6) - slurry
+        Dim Qn = (W - Pub / 2 - dx / t) / (0.5 + Math.Cos(Math.PI / 6) / t)
+        Dim Pline = (dx + Qn * Math.Cos(Math.PI / 6)) / 0.5
+        ' side friction: K0 sigma'v (capped at its value 16 ft down, the panel length less 2 ft) on
+        ' each 2 ft strip of the wedge's side, times tan phi
+        Dim sides = 0.0
+        For z = 2 To 20 Step 2
+            Dim sv = Math.Min(0.12 * z - 0.0624 * Math.Max(z - 10, 0), 0.12 * 16 - 0.0624 * 6)
+            sides += 0.5 * sv * ((H - z + 2) + (H - z)) * t / 2 * 2 * t
+        Next
+        Dim hand = (2 * sides + Qn * t) / Pline
+        Assert.InRange(hand, 1.69, 1.70)
+        Assert.InRange(SL.FSpanel(k), hand * 0.999, hand * 1.001)
+    End Sub
+End Class
