@@ -69,7 +69,7 @@ Module MainWindowRun
             For Each G In Groups
                 G.PerformLayout()
             Next
-            Dim Buttons = Groups.SelectMany(Function(g) Descendants(g).OfType(Of ButtonBase)().Where(Function(b) b.Visible).
+            Dim Buttons = Groups.SelectMany(Function(g) Reachable(g).
                                              Select(Function(b) Page.RectangleToClient(b.RectangleToScreen(b.ClientRectangle)))).ToList()
             ' the page as wide as it is at the window's own size (1280 wide), which a smaller screen clips
             Dim Area = Page.ClientRectangle
@@ -124,6 +124,16 @@ Module MainWindowRun
             Next
         Next
         Return Ids
+    End Function
+
+    ''' <summary>
+    ''' The buttons of a group that a user reaches: those it shows, or the one button of a group
+    ''' folded for want of room (as the ribbon library folds them), which opens it.
+    ''' </summary>
+    Private Function Reachable(G As Control) As IEnumerable(Of ButtonBase)
+        Dim Fold = G.Controls.OfType(Of Button)().Where(Function(b) b.Visible AndAlso b.Text = G.Text & " " & ChrW(&H25BE)).ToList()
+        If Fold.Count > 0 Then Return Fold
+        Return Descendants(G).OfType(Of ButtonBase)().Where(Function(b) b.Visible)
     End Function
 
     Friend Iterator Function Descendants(C As Control) As IEnumerable(Of Control)
