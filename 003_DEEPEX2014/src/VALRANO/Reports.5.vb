@@ -195,7 +195,9 @@ Partial Module Reports
             Dim width As Integer = bmp.Width()
             Dim height As Integer = bmp.Height + heightBase
             Dim graph As Bitmap = New Bitmap(width, height, PixelFormat.Format32bppArgb)
-            graph.SetResolution(bmp.HorizontalResolution, bmp.VerticalResolution)
+            ' A new Bitmap under Mono reports 0 dpi, which SetResolution refuses: the screen's dpi, that a new
+            ' Bitmap has on Windows, stands in.
+            graph.SetResolution(If(bmp.HorizontalResolution > 0, bmp.HorizontalResolution, Graphics.FromImage(graph).DpiX), If(bmp.VerticalResolution > 0, bmp.VerticalResolution, Graphics.FromImage(graph).DpiY))
             Dim rect As Graphics = Graphics.FromImage(graph)
             Dim line As Pen = New Pen(Color.Black, 1)
             rect.Clear(Color.White)
@@ -243,7 +245,9 @@ Partial Module Reports
             Dim width As Integer = bmp.Width()
             Dim height As Integer = bmp.Height + heightRow * 3
             Dim graph As Bitmap = New Bitmap(width, height, PixelFormat.Format32bppArgb)
-            graph.SetResolution(bmp.HorizontalResolution, bmp.VerticalResolution)
+            ' A new Bitmap under Mono reports 0 dpi, which SetResolution refuses: the screen's dpi, that a new
+            ' Bitmap has on Windows, stands in.
+            graph.SetResolution(If(bmp.HorizontalResolution > 0, bmp.HorizontalResolution, Graphics.FromImage(graph).DpiX), If(bmp.VerticalResolution > 0, bmp.VerticalResolution, Graphics.FromImage(graph).DpiY))
             Dim rect As Graphics = Graphics.FromImage(graph)
             Dim line As Pen = New Pen(Color.Black, 1)
             rect.Clear(Color.White)
