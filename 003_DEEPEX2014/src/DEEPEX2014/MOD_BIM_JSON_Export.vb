@@ -127,6 +127,10 @@ Partial Module MOD_BIM_JSON_Export
             ' leaves any existing file untouched. WriteAllText overwrites an existing file. The
             ' original exception is kept as InnerException.
             Try
+                ' The walls are looked up in the project's DeepExLink model, which a new project leaves
+                ' empty until something fills it (the 3D views build it from the project when they
+                ' open, as this does).
+                If Not P3.DxLinkWrap.wallPerimetersUpdated Then P3.InitializeFromProject()
                 Dim IFCheader As String = GenerateIFCHeader()
                 Dim IFCbody As String = ExportDeepEXproject(P3)
                 Dim IFCfooter As String = GenerateIFCFooter()
