@@ -458,7 +458,7 @@ Partial Class FRM_Wall
         'FRM_Wall
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, WALL_TYPE_SecantPile_Steel_SingleChannel)
-        Me.AutoSize = True
+        Me.AutoSize = False
         Me.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
         Me.BackColor = System.Drawing.Color.FromArgb(CType(CType(213, Byte), Integer), CType(CType(228, Byte), Integer), CType(CType(242, Byte), Integer))
         Me.ClientSize = New System.Drawing.Size(1427, 881)
