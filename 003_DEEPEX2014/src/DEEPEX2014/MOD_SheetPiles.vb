@@ -155,9 +155,10 @@ Public Module MOD_SheetPiles
         ListRemoveDuplicates(SheetPileListOfManufacturers)
     End Function
     ''' <summary>
-    ''' Lists column 0 of every row after the header.
+    ''' Lists column 0 of every row after the header, in place of what the list held.
     ''' </summary>
     Public Sub PopulateSheetPileList(ByRef MyCBX As ComboBox)
+        MyCBX.Items.Clear()
         Dim M As String
         Dim FILENAME As Integer
         Dim i As Integer
