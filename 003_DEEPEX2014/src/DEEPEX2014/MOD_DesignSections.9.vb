@@ -392,15 +392,19 @@ NextI:
         Dim t As String
         Dim tf As Boolean
         Try
-            ' A sender whose string form is numeric returns here; anything else falls through to
-            ' the late-bound Text checks below. Exceptions in this block are discarded.
+            ' A sender whose string form is numeric returns after the sign check below; anything
+            ' else falls through to the late-bound Text checks. Exceptions in this block are
+            ' discarded.
             If IsNumeric(sender.ToString) = True Then
                 tf = True
-                If n < 0 Then Throw New Exception("Enter a positive value")
-                Exit Sub
+                n = CLng(sender.ToString)
             End If
         Catch ex As Exception
         End Try
+        If tf = True Then
+            If n < 0 Then Throw New Exception("Enter a positive value")
+            Exit Sub
+        End If
         If sender.Text.Length = 0 Then Throw New Exception("This is a required field")
         t = sender.Text
         tf = IsNumeric(t)
