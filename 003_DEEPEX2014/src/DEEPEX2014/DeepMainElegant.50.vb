@@ -77,7 +77,7 @@ Partial Public Class DeepMainElegant
                 PrintLine(195, issuesall)
                 FileClose(195)
                 Dim cmdToRun As New Process
-                cmdToRun.StartInfo = New ProcessStartInfo("notepad.exe", errorOutput)
+                cmdToRun.StartInfo = New ProcessStartInfo("notepad.exe", errorOutput.Replace("\", "/"))
                 cmdToRun.Start()
 
             Else

@@ -216,10 +216,12 @@ Partial Public Class DeepMainElegant
             If WriteTemporaryFilesInMyDocuments Then
                 fname = PARATIE_TemporaryDirectory & PARATIE_DES & N & ".d"
             End If
-            ' The path is quoted so that a path with spaces reaches Notepad as one argument.
+            ' The path is quoted so that a path with spaces reaches Notepad as one argument, and
+            ' goes with "/" (as Windows also takes it): Mono parses the arguments as a shell does,
+            ' where a "\" escapes the next character and is lost.
             msg = """" & fname & """"
             Dim po As New Process
-            po.StartInfo = New ProcessStartInfo("notepad.exe", msg)
+            po.StartInfo = New ProcessStartInfo("notepad.exe", msg.Replace("\", "/"))
             ' The catch covers only failures to build the path or start the process. Notepad
             ' itself deals with a file that does not exist.
             po.Start()
@@ -243,7 +245,7 @@ Partial Public Class DeepMainElegant
             End If
             msg = """" & fname & """"
             Dim po As New Process
-            po.StartInfo = New ProcessStartInfo("notepad.exe", msg)
+            po.StartInfo = New ProcessStartInfo("notepad.exe", msg.Replace("\", "/"))
             po.Start()
         Catch ex As Exception
             msg = lstr(5140) & vbCrLf
@@ -265,7 +267,7 @@ Partial Public Class DeepMainElegant
             End If
             msg = """" & fname & """"
             Dim po As New Process
-            po.StartInfo = New ProcessStartInfo("notepad.exe", msg)
+            po.StartInfo = New ProcessStartInfo("notepad.exe", msg.Replace("\", "/"))
             po.Start()
         Catch ex As Exception
             msg = lstr(5140) & vbCrLf
@@ -317,7 +319,7 @@ Partial Public Class DeepMainElegant
             End If
             msg = """" & fname & """"
             Dim po As New Process
-            po.StartInfo = New ProcessStartInfo("notepad.exe", msg)
+            po.StartInfo = New ProcessStartInfo("notepad.exe", msg.Replace("\", "/"))
             po.Start()
         Catch ex As Exception
             msg = lstr(5140) & vbCrLf

@@ -54,7 +54,9 @@ Partial Module MOD_DeepCommandCenter
                 PrintLine(195, X)
                 FileClose(195)
                 Dim PROCESS As New System.Diagnostics.Process
-                PROCESS.StartInfo = New System.Diagnostics.ProcessStartInfo("notepad.exe", OutFile)
+                ' The path goes with "/" (as Windows also takes it): Mono parses the arguments as a
+                ' shell does, where a "\" escapes the next character and is lost.
+                PROCESS.StartInfo = New System.Diagnostics.ProcessStartInfo("notepad.exe", OutFile.Replace("\", "/"))
                 PROCESS.Start()
             End If
 

@@ -36,7 +36,7 @@ Partial Module MOD_OpenSees
             'Opzione: apre file di input in notepad
             If optOpen Then
                 Dim NewProcess As System.Diagnostics.Process = New System.Diagnostics.Process
-                NewProcess.StartInfo = New System.Diagnostics.ProcessStartInfo("notepad.exe", myname)
+                NewProcess.StartInfo = New System.Diagnostics.ProcessStartInfo("notepad.exe", myname.Replace("\", "/"))
                 ' Notepad gets the path as its only argument, so the file must already be closed.
                 NewProcess.Start()
             End If

@@ -311,7 +311,7 @@ Public Module MOD_ScratchWriter
 
             '' and finally, the diferences file is opened with notepad
             Dim p As New Process()
-            p.StartInfo = New ProcessStartInfo("notepad.exe", newLogFile.DestinationFile)
+            p.StartInfo = New ProcessStartInfo("notepad.exe", newLogFile.DestinationFile.Replace("\", "/"))
             p.Start()
 
 
@@ -389,7 +389,7 @@ Public Module MOD_ScratchWriter
             '' and finally, the diferences file is opened with notepad
             If tempB Then
                 Dim p As New Process()
-                p.StartInfo = New ProcessStartInfo("notepad.exe", newLogFile.DestinationFile)
+                p.StartInfo = New ProcessStartInfo("notepad.exe", newLogFile.DestinationFile.Replace("\", "/"))
                 p.Start()
             End If
 
