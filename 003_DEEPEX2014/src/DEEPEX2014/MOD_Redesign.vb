@@ -710,7 +710,7 @@ Public Module MOD_Redesign
         iSmax = ST.Count - 1
         ' With a single zone the work is delegated, and every result lands in index 0.
         If tmpBool = False Then
-            Redesign_Wall_DetCritical(MyW, ST, MlocR(0), MlocL(0), PlocR(0), PlocL(0), tmpD, tmpR, iERloc(0), nERloc(0), iELloc(0), nELloc(0))
+            Redesign_Wall_DetCritical(MyW, ST, MlocR(0), MlocL(0), PlocR(0), PlocL(0), tmpD, tmpR, iELloc(0), iERloc(0), nELloc(0), nERloc(0))
         Else
 
 
