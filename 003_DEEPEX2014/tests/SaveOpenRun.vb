@@ -5,8 +5,8 @@ Imports DEEPEX2014
 ''' <summary>
 ''' The program's own save and open, run as its own process by SaveOpenTests (started as MainWindowRun
 ''' starts the main window, with the argument "saveopen"). A project made with the SOE wizard (metric
-''' units, one wall with tiebacks 8 m deep, a soil and the wall section given values of their own in
-''' the forms the wizard opens); Calc All; Save As through the file dialog (results saved with the
+''' units, a caisson quay wall 13 m high dredged 8 m, sized by the wizard, a soil given values of
+''' its own in the soil form the wizard opens); Calc All; Save As through the file dialog (results saved with the
 ''' project); the Open dialog cancelled; the file opened with Open through the file dialog (results
 ''' loaded); Calc All again. What the program holds at each step, and the results summary each Calc All
 ''' shows, are printed as lines.
@@ -18,7 +18,7 @@ Module SaveOpenRun
     Private Busy As Boolean
     Private Stage As Integer
     Private Closing As Boolean
-    Private WallChosen, SoilsEdited, WallEdited As Boolean
+    Private WallChosen, SoilsEdited As Boolean
     ''' <summary>What the next file dialog is given: a path, or Nothing for Cancel.</summary>
     Private FileToGive As String
     Private ProjectFile As String
@@ -63,18 +63,14 @@ Module SaveOpenRun
                     ' the wall type on the dimensions page, the soil types and the wall section edited
                     ' on their pages, then Next to the end
                     Select Case CType(F.Controls.Find("TBC_Wizard", True)(0), TabControl).SelectedIndex
-                        Case 1 : If Not WallChosen Then Press("One wall with tiebacks") : Enter(F, "TXT_D", "8") : Enter(F, "TXT_Hwall", "13") : WallChosen = True
+                        Case 1 : If Not WallChosen Then Press("Caisson walls") : Enter(F, "TXT_D", "8") : Enter(F, "TXT_Hwall", "13") : WallChosen = True
                         Case 2 : If Not SoilsEdited Then SoilsEdited = True : PostNamed("BTN_EDIT_SOIL_TYPES") : Return
-                        Case 3 : If Not WallEdited Then WallEdited = True : PostNamed("BTN_SectionData") : Return
                     End Select
-                    PressNamed("BTN_Next") : Return
+                    PostNamed("BTN_Next") : Return
+                Case "FRM_WaveOptions" : PressNamed("BTNOk") : Return
+                Case "FRM_SeismicNew" : PressNamed("BTN_ok") : Return
                 Case "SoilData"
                     Enter(F, "TXTfr", "33.5") : Enter(F, "TXTgt", "19.25") : Enter(F, "TXTc", "3")
-                    PressNamed("BTNOk") : Return
-                Case "FRM_Wall"
-                    Enter(F, "TXT_Name", "Wall R")
-                    Dim Sheets = CType(F.Controls.Find("CBX_SheetPile1A", True)(0), ComboBox)
-                    Sheets.SelectedIndex = Sheets.Items.IndexOf("PZ27")
                     PressNamed("BTNOk") : Return
                 Case "FRM_SummaryPage"
                     ' the results summary that Calc All shows, as the user reads it
@@ -113,8 +109,9 @@ Module SaveOpenRun
     Private Function Held() As String
         Dim P = MOD_3D_Project.Project3D
         Dim R = P.DesignSections(0).Staging(0).Wres.RES
-        Return String.Format(CultureInfo.InvariantCulture, "soilFR={0} soilgt={1} soilc={2} wallName={3} wallSheet={4} moments={5:0.###}/{6:0.###} calculated={7}",
-                             P.Soils(1).FR, P.Soils(1).gt, P.Soils(1).c, P.WallSections(0).Name, P.WallSections(0).Sheet.Designation,
+        Dim RT = P.DesignSections(0).Staging(0).RT_Wal
+        Return String.Format(CultureInfo.InvariantCulture, "soilFR={0} soilgt={1} soilc={2} wallB={3} wallH={4} moments={5:0.###}/{6:0.###} calculated={7}",
+                             P.Soils(1).FR, P.Soils(1).gt, P.Soils(1).c, RT.B, RT.H,
                              R.MmaxP, R.MmaxN, ModMain.IsCalculated)
     End Function
 

@@ -148,9 +148,15 @@ Partial Public Class DeepMainElegant
 
         TimerGettingStarted.Start()
         ' A dialog that ends its ShowDialog with Hide (as most of the program's do) leaves, under
-        ' Mono, the windows it disabled disabled; .NET enables them again. The window is enabled
-        ' once no dialog is shown.
-        AddHandler Application.Idle, Sub() If Not Enabled AndAlso Not Application.OpenForms.Cast(Of Form).Any(Function(f) f IsNot Me AndAlso f.Modal AndAlso f.Visible) Then Enabled = True
+        ' Mono, the windows it disabled disabled; .NET enables them again. A window (this one, or a
+        ' dialog such as the wizard that opened another) is enabled once no dialog opened after it
+        ' is shown.
+        AddHandler Application.Idle, Sub()
+                                         Dim Shown = Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible).ToList()
+                                         For i = 0 To Shown.Count - 1
+                                             If Not Shown(i).Enabled AndAlso Not Shown.Skip(i + 1).Any(Function(f) f.Modal) Then Shown(i).Enabled = True
+                                         Next
+                                     End Sub
 
     End Sub
 
