@@ -100,10 +100,10 @@ Class NLcircularTunnel
 
         'record the model
         RecordModel()
-        RunAnalysis(analysisDir, mainDirectory, postProcessingDirectory, FEMengineDIR, 1, 0)
+        Dim lastStage As Integer = RunAnalysis(analysisDir, mainDirectory, postProcessingDirectory, FEMengineDIR, 1, 0)
 
         'retrieve results
-        import(postProcessingDirectory, Results)
+        import(postProcessingDirectory, Results, lastStage)
 
     End Sub
 #Region "Model Construction"
@@ -740,7 +740,10 @@ Class NLcircularTunnel
 
 #Region "Analysis, Post Processing and importing results"
 
-    Public Sub RunAnalysis(analysisUrl As String, ModelUrl As String, PostProcessingUrl As String, ByRef FEMengineDIR As String, ByRef algorithm As Integer, ByRef combinealgos As Integer)
+    ''' <summary>
+    ''' Runs the engine on the model and returns the last stage whose results it wrote.
+    ''' </summary>
+    Public Function RunAnalysis(analysisUrl As String, ModelUrl As String, PostProcessingUrl As String, ByRef FEMengineDIR As String, ByRef algorithm As Integer, ByRef combinealgos As Integer) As Integer
         Dim Info As New ProcessStartInfo
         Info.FileName = (FEMengineDIR & "FEMengine.exe").Replace("\"c, IO.Path.DirectorySeparatorChar) ' as systematicInteractor.RunAnalysis: under Mono a "\" in the path moves the engine's folder
         ' Paths are quoted so that folders containing spaces stay single arguments.
@@ -754,15 +757,19 @@ Class NLcircularTunnel
         exproc.WaitForExit()
 
         Dim exitcode As Integer = exproc.ExitCode << 24 >> 24 ' the engine's code, read back as the signed byte a process status is on Linux (its -1 arrives as 255)
+        ' -1: every stage is solved. Any other code is the stage the engine stopped at (the model's
+        ' stage i is the section's stage i): its results are written, those of later stages are not.
         Select Case exitcode
             Case -1
+                Return DSref.GetNumberOfStages()
             Case Else
+                Return exitcode
         End Select
-    End Sub
+    End Function
 
-    Public Sub import(ByVal resultsUrl As String, ByRef Results As List(Of TunnelSegmentResults))
+    Public Sub import(ByVal resultsUrl As String, ByRef Results As List(Of TunnelSegmentResults), ByVal lastStage As Integer)
         '1. import displacements
-        For stg = 0 To DSref.GetNumberOfStages()
+        For stg = 0 To lastStage
             Dim dispFile As String = resultsUrl & "/OUTdisp" & stg & ".txt"
             Dim Dispsr As New StreamReader(dispFile)
             ' Displacements accumulate: stage 0 is taken as read, and each later stage adds its
@@ -772,7 +779,7 @@ Class NLcircularTunnel
             Dispsr.Dispose()
         Next
 
-        For stg = 0 To DSref.GetNumberOfStages()
+        For stg = 0 To lastStage
             '2. import stresses
             Dim stressFile As String = resultsUrl & "/OUTstress" & stg & ".txt"
             Dim stressSr As New StreamReader(stressFile)

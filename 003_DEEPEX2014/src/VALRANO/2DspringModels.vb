@@ -62,8 +62,8 @@ Public Class TunnelSoilSpring
         Me.Stension = Stension
         Me.Scomp = Scomp
 
-        DirX = dirx
-        DirY = diry
+        Me.DirX = dirx
+        Me.DirY = diry
 
     End Sub
 
