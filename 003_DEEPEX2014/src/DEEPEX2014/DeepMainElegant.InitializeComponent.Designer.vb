@@ -134,7 +134,7 @@ Partial Class DeepMainElegant
         Me.RibbonGroup44 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup44", .Text = "Calculate"}
         Me.RibbonGroup45 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup45", .Text = "Summary"}
         Me.RBTN_ShowWarnings = New Elegant.Ui.Button() With {.Name = "RBTN_ShowWarnings", .Text = "ShowWarnings"}
-        Me.RBTN_ShowSummaryALL = New Elegant.Ui.Button() With {.Name = "RBTN_ShowSummaryALL", .Text = "ShowSummaryALL"}
+        Me.RBTN_ShowSummaryALL = New Elegant.Ui.Button() With {.Name = "RBTN_ShowSummaryALL", .Text = "ShowSummaryALL", .Tag = 2}
         Me.RBTN_ShowSummary = New Elegant.Ui.Button() With {.Name = "RBTN_ShowSummary", .Text = "ShowSummary"}
         Me.RibbonGroup46 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup46", .Text = "Print"}
         Me.RBTN_Print_Screen = New Elegant.Ui.Button() With {.Name = "RBTN_Print_Screen", .Text = "Print Screen"}
@@ -301,8 +301,8 @@ Partial Class DeepMainElegant
         Me.RBTM_EQ_WoodAuto = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_WoodAuto", .Text = "EQ WoodAuto"}
         Me.RBTM_EQ_User = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_User", .Text = "EQ User"}
         Me.PopupMenu2 = New Elegant.Ui.PopupMenu()
-        Me.RBTM_EQ_PAR_Pervious = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_PAR_Pervious", .Text = "EQ PAR Pervious"}
-        Me.RBTM_EQ_PAR_Impervious = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_PAR_Impervious", .Text = "EQ PAR Impervious"}
+        Me.RBTM_EQ_PAR_Pervious = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_PAR_Pervious", .Text = "EQ PAR Pervious", .Tag = 1}
+        Me.RBTM_EQ_PAR_Impervious = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_PAR_Impervious", .Text = "EQ PAR Impervious", .Tag = 0}
         Me.PopupMenu3 = New Elegant.Ui.PopupMenu()
         Me.RBTM_Analysis_Conventional = New Elegant.Ui.Button() With {.Name = "RBTM_Analysis_Conventional", .Text = "Analysis Conventional"}
         Me.RBTM_Analysis_Paratie = New Elegant.Ui.Button() With {.Name = "RBTM_Analysis_Paratie", .Text = "Analysis Paratie"}
@@ -470,7 +470,7 @@ Partial Class DeepMainElegant
         Me.RBTM_CONC_NTC2008 = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_NTC2008", .Text = "CONC NTC2008"}
         Me.Separator32 = New Elegant.Ui.Separator() With {.Name = "Separator32"}
         Me.autosaveTimer = New System.Windows.Forms.Timer()
-        Me.RBTM_EQ_PAR_Auto = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_PAR_Auto", .Text = "EQ PAR Auto"}
+        Me.RBTM_EQ_PAR_Auto = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_PAR_Auto", .Text = "EQ PAR Auto", .Tag = -1}
         Me.ColumnHeader1 = New System.Windows.Forms.ColumnHeader() With {.Name = "ColumnHeader1"}
         Me.BTN_CloseProgram = New Elegant.Ui.Button() With {.Name = "BTN_CloseProgram", .Text = "CloseProgram"}
         Me.RibbonGroup6 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup6", .Text = "Wall checks"}
@@ -608,8 +608,8 @@ Partial Class DeepMainElegant
         Me.btnAddNail = New Elegant.Ui.ToggleButton() With {.Name = "btnAddNail", .Text = "AddNail"}
         Me.btnAddNailGroup = New Elegant.Ui.ToggleButton() With {.Name = "btnAddNailGroup", .Text = "AddNailGroup"}
         Me.Separator48 = New Elegant.Ui.Separator() With {.Name = "Separator48"}
-        Me.BTN_NailsActivate = New Elegant.Ui.Button() With {.Name = "BTN_NailsActivate", .Text = "NailsActivate"}
-        Me.BTN_NailsDeactivate = New Elegant.Ui.Button() With {.Name = "BTN_NailsDeactivate", .Text = "NailsDeactivate"}
+        Me.BTN_NailsActivate = New Elegant.Ui.Button() With {.Name = "BTN_NailsActivate", .Text = "NailsActivate", .Tag = True}
+        Me.BTN_NailsDeactivate = New Elegant.Ui.Button() With {.Name = "BTN_NailsDeactivate", .Text = "NailsDeactivate", .Tag = False}
         Me.Separator49 = New Elegant.Ui.Separator() With {.Name = "Separator49"}
         Me.BTN_NailsErase = New Elegant.Ui.Button() With {.Name = "BTN_NailsErase", .Text = "NailsErase"}
         Me.RibbonGroup22 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup22", .Text = "Import"}
@@ -650,10 +650,10 @@ Partial Class DeepMainElegant
         Me.TOG_FR_OnClays2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FR_OnClays2", .Text = "FR OnClays2"}
         Me.DROP_CF_Table = New Elegant.Ui.DropDown() With {.Name = "DROP_CF_Table", .Text = "DROP CF Table"}
         Me.PopupMenu4 = New Elegant.Ui.PopupMenu()
-        Me.TOG_CF_TAB_0 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CF_TAB_0", .Text = "CF TAB 0"}
-        Me.TOG_CF_TAB_1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CF_TAB_1", .Text = "CF TAB 1"}
-        Me.TOG_CF_TAB_2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CF_TAB_2", .Text = "CF TAB 2"}
-        Me.TOG_CF_TAB_3 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CF_TAB_3", .Text = "CF TAB 3"}
+        Me.TOG_CF_TAB_0 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CF_TAB_0", .Text = "CF TAB 0", .Tag = 0}
+        Me.TOG_CF_TAB_1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CF_TAB_1", .Text = "CF TAB 1", .Tag = 1}
+        Me.TOG_CF_TAB_2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CF_TAB_2", .Text = "CF TAB 2", .Tag = 2}
+        Me.TOG_CF_TAB_3 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CF_TAB_3", .Text = "CF TAB 3", .Tag = 3}
         Me.Separator57 = New Elegant.Ui.Separator() With {.Name = "Separator57"}
         Me.TOG_CustomResultAxisPos = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CustomResultAxisPos", .Text = "CustomResultAxisPos"}
         Me.NUM_ResultAxesZ = New Elegant.Ui.NumericUpDown() With {.Name = "NUM_ResultAxesZ"}
@@ -668,14 +668,14 @@ Partial Class DeepMainElegant
         Me.Separator61 = New Elegant.Ui.Separator() With {.Name = "Separator61"}
         Me.BTN_SCODES_GEN_AASHTO2010 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_AASHTO2010", .Text = "SCODES GEN AASHTO2010"}
         Me.Separator62 = New Elegant.Ui.Separator() With {.Name = "Separator62"}
-        Me.BTN_STRC_US_AASHTO = New Elegant.Ui.Button() With {.Name = "BTN_STRC_US_AASHTO", .Text = "STRC US AASHTO"}
+        Me.BTN_STRC_US_AASHTO = New Elegant.Ui.Button() With {.Name = "BTN_STRC_US_AASHTO", .Text = "STRC US AASHTO", .Tag = 4}
         Me.Separator_SlopeType = New Elegant.Ui.Separator() With {.Name = "Separator_SlopeType"}
-        Me.TOG_SLOPE_CHAR_0 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_0", .Text = "SLOPE CHAR 0"}
-        Me.TOG_SLOPE_CHAR_1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_1", .Text = "SLOPE CHAR 1"}
-        Me.TOG_SLOPE_CHAR_2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_2", .Text = "SLOPE CHAR 2"}
-        Me.TOG_SLOPE_CHAR_3 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_3", .Text = "SLOPE CHAR 3"}
-        Me.TOG_SLOPE_CHAR_4 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_4", .Text = "SLOPE CHAR 4"}
-        Me.TOG_SLOPE_CHAR_5 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_5", .Text = "SLOPE CHAR 5"}
+        Me.TOG_SLOPE_CHAR_0 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_0", .Text = "SLOPE CHAR 0", .Tag = 0}
+        Me.TOG_SLOPE_CHAR_1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_1", .Text = "SLOPE CHAR 1", .Tag = 1}
+        Me.TOG_SLOPE_CHAR_2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_2", .Text = "SLOPE CHAR 2", .Tag = 2}
+        Me.TOG_SLOPE_CHAR_3 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_3", .Text = "SLOPE CHAR 3", .Tag = 3}
+        Me.TOG_SLOPE_CHAR_4 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_4", .Text = "SLOPE CHAR 4", .Tag = 4}
+        Me.TOG_SLOPE_CHAR_5 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_5", .Text = "SLOPE CHAR 5", .Tag = 5}
         Me.Panel6 = New System.Windows.Forms.Panel() With {.Name = "Panel6", .Location = New System.Drawing.Point(3, 81)}
         Me.btnMoveUp = New Elegant.Ui.Button() With {.Name = "btnMoveUp", .Text = "MoveUp"}
         Me.btnMoveDown = New Elegant.Ui.Button() With {.Name = "btnMoveDown", .Text = "MoveDown"}
@@ -728,13 +728,13 @@ Partial Class DeepMainElegant
         Me.btnMaterialTimber = New Elegant.Ui.Button() With {.Name = "btnMaterialTimber", .Text = "MaterialTimber"}
         Me.DRP_ProblemType = New Elegant.Ui.DropDown() With {.Name = "DRP_ProblemType", .Text = "ProblemType"}
         Me.PopupMenu51 = New Elegant.Ui.PopupMenu()
-        Me.TOG_ProblemType_Auto = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ProblemType_Auto", .Text = "ProblemType Auto"}
-        Me.TOG_ProblemType_0 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ProblemType_0", .Text = "ProblemType 0"}
-        Me.TOG_ProblemType_1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ProblemType_1", .Text = "ProblemType 1"}
-        Me.TOG_ProblemType_3 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ProblemType_3", .Text = "ProblemType 3"}
+        Me.TOG_ProblemType_Auto = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ProblemType_Auto", .Text = "ProblemType Auto", .Tag = -1}
+        Me.TOG_ProblemType_0 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ProblemType_0", .Text = "ProblemType 0", .Tag = 0}
+        Me.TOG_ProblemType_1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ProblemType_1", .Text = "ProblemType 1", .Tag = 1}
+        Me.TOG_ProblemType_3 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ProblemType_3", .Text = "ProblemType 3", .Tag = 3}
         Me.Separator66 = New Elegant.Ui.Separator() With {.Name = "Separator66"}
         Me.BTN_LinkDS = New Elegant.Ui.Button() With {.Name = "BTN_LinkDS", .Text = "LinkDS"}
-        Me.TOG_ProblemType_2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ProblemType_2", .Text = "ProblemType 2"}
+        Me.TOG_ProblemType_2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ProblemType_2", .Text = "ProblemType 2", .Tag = 2}
         Me.BTN_STR_MatChange2 = New Elegant.Ui.SplitButton() With {.Name = "BTN_STR_MatChange2", .Text = "STR MatChange2"}
         Me.PopupMenu52 = New Elegant.Ui.PopupMenu()
         Me.BTN_Edit_STRmatChanges = New Elegant.Ui.Button() With {.Name = "BTN_Edit_STRmatChanges", .Text = "Edit STRmatChanges"}
@@ -868,9 +868,9 @@ Partial Class DeepMainElegant
         Me.DRP_BEAM_LEM = New Elegant.Ui.DropDown() With {.Name = "DRP_BEAM_LEM", .Text = "BEAM LEM"}
         Me.PopupMenu63 = New Elegant.Ui.PopupMenu()
         Me.Separator85 = New Elegant.Ui.Separator() With {.Name = "Separator85"}
-        Me.BTN_LEM_Blum = New Elegant.Ui.Button() With {.Name = "BTN_LEM_Blum", .Text = "LEM Blum"}
-        Me.BTN_LEM_FHWA = New Elegant.Ui.Button() With {.Name = "BTN_LEM_FHWA", .Text = "LEM FHWA"}
-        Me.BTN_LEM_SIMPLE_SPAN_NEG = New Elegant.Ui.Button() With {.Name = "BTN_LEM_SIMPLE_SPAN_NEG", .Text = "LEM SIMPLE SPAN NEG"}
+        Me.BTN_LEM_Blum = New Elegant.Ui.Button() With {.Name = "BTN_LEM_Blum", .Text = "LEM Blum", .Tag = CInt(BEAM_ANALYSIS_TYPE.BEAM_ON_ELASTIC_SP)}
+        Me.BTN_LEM_FHWA = New Elegant.Ui.Button() With {.Name = "BTN_LEM_FHWA", .Text = "LEM FHWA", .Tag = CInt(BEAM_ANALYSIS_TYPE.BEAM_ON_ELASTIC_SP_fhwa)}
+        Me.BTN_LEM_SIMPLE_SPAN_NEG = New Elegant.Ui.Button() With {.Name = "BTN_LEM_SIMPLE_SPAN_NEG", .Text = "LEM SIMPLE SPAN NEG", .Tag = CInt(BEAM_ANALYSIS_TYPE.SIMPLE_SPAN_NEG)}
         Me.BTN_WALL_NEG_MOMENT = New Elegant.Ui.Button() With {.Name = "BTN_WALL_NEG_MOMENT", .Text = "WALL NEG MOMENT"}
         Me.RBTM_Drive_AdaptiveApparent = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_AdaptiveApparent", .Text = "Drive AdaptiveApparent"}
         Me.RibbonGroup26 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup26", .Text = "Copy to folder"}
@@ -888,7 +888,7 @@ Partial Class DeepMainElegant
         Me.TOG_ShearStrength = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ShearStrength", .Text = "ShearStrength"}
         Me.Separator91 = New Elegant.Ui.Separator() With {.Name = "Separator91"}
         Me.Separator90 = New Elegant.Ui.Separator() With {.Name = "Separator90"}
-        Me.BTN_LEM_CT_SHORING_MANUAL = New Elegant.Ui.Button() With {.Name = "BTN_LEM_CT_SHORING_MANUAL", .Text = "LEM CT SHORING MANUAL"}
+        Me.BTN_LEM_CT_SHORING_MANUAL = New Elegant.Ui.Button() With {.Name = "BTN_LEM_CT_SHORING_MANUAL", .Text = "LEM CT SHORING MANUAL", .Tag = CInt(BEAM_ANALYSIS_TYPE.CONT_SPAN_NEG)}
         Me.RBTM_DR_Below_UserSlopes = New Elegant.Ui.Button() With {.Name = "RBTM_DR_Below_UserSlopes", .Text = "DR Below UserSlopes"}
         Me.Separator92 = New Elegant.Ui.Separator() With {.Name = "Separator92"}
         Me.BTN_DR_UserPressureBelowGrade_Edit = New Elegant.Ui.Button() With {.Name = "BTN_DR_UserPressureBelowGrade_Edit", .Text = "DR UserPressureBelowGrade Edit"}
@@ -941,7 +941,7 @@ Partial Class DeepMainElegant
         Me.BTN_HydStruts = New Elegant.Ui.Button() With {.Name = "BTN_HydStruts", .Text = "HydStruts"}
         Me.BTN_Drive_KaKo = New Elegant.Ui.Button() With {.Name = "BTN_Drive_KaKo", .Text = "Drive KaKo"}
         Me.RBTM_Water_Balance = New Elegant.Ui.Button() With {.Name = "RBTM_Water_Balance", .Text = "Water Balance"}
-        Me.BTN_CODEMODE_ASD1989 = New Elegant.Ui.Button() With {.Name = "BTN_CODEMODE_ASD1989", .Text = "CODEMODE ASD1989"}
+        Me.BTN_CODEMODE_ASD1989 = New Elegant.Ui.Button() With {.Name = "BTN_CODEMODE_ASD1989", .Text = "CODEMODE ASD1989", .Tag = 1}
         Me.BTN_TEST_PASSIVE_CUSTOM = New Elegant.Ui.Button() With {.Name = "BTN_TEST_PASSIVE_CUSTOM", .Text = "TEST PASSIVE CUSTOM"}
         Me.RBTN_Results_SHapparent = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_SHapparent", .Text = "SHapparent"}
         Me.Separator99 = New Elegant.Ui.Separator() With {.Name = "Separator99"}
@@ -969,9 +969,9 @@ Partial Class DeepMainElegant
         Me.BTN_SLP_CENTER_PT_LOW_SUPPORT_R = New Elegant.Ui.Button() With {.Name = "BTN_SLP_CENTER_PT_LOW_SUPPORT_R", .Text = "SLP CENTER PT LOW SUPPORT R"}
         Me.SPLT_TIEBACK_STR_MODE = New Elegant.Ui.SplitButton() With {.Name = "SPLT_TIEBACK_STR_MODE", .Text = "TIEBACK STR MODE"}
         Me.PopupMenu68 = New Elegant.Ui.PopupMenu()
-        Me.TOG_TB_STR_DEFAULT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TB_STR_DEFAULT", .Text = "TB STR DEFAULT"}
-        Me.TOG_TB_STR_Custom = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TB_STR_Custom", .Text = "TB STR Custom"}
-        Me.TOG_TB_STR_CODE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TB_STR_CODE", .Text = "TB STR CODE"}
+        Me.TOG_TB_STR_DEFAULT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TB_STR_DEFAULT", .Text = "TB STR DEFAULT", .Tag = 0}
+        Me.TOG_TB_STR_Custom = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TB_STR_Custom", .Text = "TB STR Custom", .Tag = 1}
+        Me.TOG_TB_STR_CODE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TB_STR_CODE", .Text = "TB STR CODE", .Tag = 2}
         Me.ButtonGenerateHoloLink = New System.Windows.Forms.Button() With {.Name = "ButtonGenerateHoloLink", .Text = "ButtonGenerateHoloLink", .Location = New System.Drawing.Point(3, 29)}
         Me.TOG_ShowSPT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ShowSPT", .Text = "ShowSPT"}
         Me.Separator74 = New Elegant.Ui.Separator() With {.Name = "Separator74"}
@@ -986,9 +986,9 @@ Partial Class DeepMainElegant
         Me.BTN_Drive_GermanEAB = New Elegant.Ui.Button() With {.Name = "BTN_Drive_GermanEAB", .Text = "Drive GermanEAB"}
         Me.SPL_BORING_SHOW = New Elegant.Ui.SplitButton() With {.Name = "SPL_BORING_SHOW", .Text = "SPL BORING SHOW"}
         Me.PopupMenu46 = New Elegant.Ui.PopupMenu()
-        Me.BTN_BOR_EXACT = New Elegant.Ui.Button() With {.Name = "BTN_BOR_EXACT", .Text = "BOR EXACT"}
-        Me.BTN_BOR_SIDE = New Elegant.Ui.Button() With {.Name = "BTN_BOR_SIDE", .Text = "BOR SIDE"}
-        Me.BTN_BOR_SIDE_TABLE = New Elegant.Ui.Button() With {.Name = "BTN_BOR_SIDE_TABLE", .Text = "BOR SIDE TABLE"}
+        Me.BTN_BOR_EXACT = New Elegant.Ui.Button() With {.Name = "BTN_BOR_EXACT", .Text = "BOR EXACT", .Tag = BoringShow_OnActualLocation}
+        Me.BTN_BOR_SIDE = New Elegant.Ui.Button() With {.Name = "BTN_BOR_SIDE", .Text = "BOR SIDE", .Tag = BoringShow_OnSide}
+        Me.BTN_BOR_SIDE_TABLE = New Elegant.Ui.Button() With {.Name = "BTN_BOR_SIDE_TABLE", .Text = "BOR SIDE TABLE", .Tag = BoringShow_OnSideAndTable}
         Me.BTN_GenHoloItems = New Elegant.Ui.Button() With {.Name = "BTN_GenHoloItems", .Text = "GenHoloItems"}
         Me.TOG_CNmethodStiffness = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CNmethodStiffness", .Text = "CNmethodStiffness"}
         Me.Panel13 = New Elegant.Ui.Panel() With {.Name = "Panel13"}
@@ -998,18 +998,18 @@ Partial Class DeepMainElegant
         Me.Panel17 = New Elegant.Ui.Panel() With {.Name = "Panel17"}
         Me.RibbonContextualTabGroup1 = New Elegant.Ui.RibbonContextualTabGroup()
         Me.RibbonGroupFEM = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupFEM", .Text = "FEM results"}
-        Me.TOG_FEM_Uwater = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_Uwater", .Text = "FEM Uwater"}
-        Me.TOG_FEM_WaterH = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_WaterH", .Text = "FEM WaterH"}
-        Me.TOG_FEM_SVT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_SVT", .Text = "FEM SVT"}
-        Me.TOG_FEM_SVE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_SVE", .Text = "FEM SVE"}
+        Me.TOG_FEM_Uwater = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_Uwater", .Text = "FEM Uwater", .Tag = FEM_Plotter.RES_WATER_U}
+        Me.TOG_FEM_WaterH = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_WaterH", .Text = "FEM WaterH", .Tag = FEM_Plotter.RES_WATER_H}
+        Me.TOG_FEM_SVT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_SVT", .Text = "FEM SVT", .Tag = FEM_Plotter.RES_SIGMAZZ_TOT}
+        Me.TOG_FEM_SVE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_SVE", .Text = "FEM SVE", .Tag = FEM_Plotter.RES_SIGMAZZ_EFF}
         Me.TOG_FEM_MESH = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_MESH", .Text = "FEM MESH"}
         Me.RibbonTabPage3 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage3", .Text = "View"}
         Me.RibbonTabPage4 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage4", .Text = "Reports, cost and schedule"}
         Me.RibbonTabPage8 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage8", .Text = "Result views"}
-        Me.TOG_FEM_ShE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_ShE", .Text = "FEM ShE"}
-        Me.TOG_FEM_SHEAR = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_SHEAR", .Text = "FEM SHEAR"}
-        Me.TOG_FEM_DX = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_DX", .Text = "FEM DX"}
-        Me.TOG_FEM_DZ = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_DZ", .Text = "FEM DZ"}
+        Me.TOG_FEM_ShE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_ShE", .Text = "FEM ShE", .Tag = FEM_Plotter.RES_SIGMAXX}
+        Me.TOG_FEM_SHEAR = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_SHEAR", .Text = "FEM SHEAR", .Tag = FEM_Plotter.RES_SHEAR_T}
+        Me.TOG_FEM_DX = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_DX", .Text = "FEM DX", .Tag = FEM_Plotter.RES_DX}
+        Me.TOG_FEM_DZ = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_DZ", .Text = "FEM DZ", .Tag = FEM_Plotter.RES_DZ}
         Me.SeparatorFEM = New Elegant.Ui.Separator() With {.Name = "SeparatorFEM"}
         Me.RBTM_Analysis_FEM = New Elegant.Ui.Button() With {.Name = "RBTM_Analysis_FEM", .Text = "Analysis FEM"}
         Me.RBTM_Analysis_FEM_LEM = New Elegant.Ui.Button() With {.Name = "RBTM_Analysis_FEM_LEM", .Text = "Analysis FEM LEM"}
@@ -1020,8 +1020,8 @@ Partial Class DeepMainElegant
         Me.RBTM_RES_D2_DM72 = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D2_DM72", .Text = "RES D2 DM72"}
         Me.Separator108 = New Elegant.Ui.Separator() With {.Name = "Separator108"}
         Me.TOG_FS_TIP_WEDGE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FS_TIP_WEDGE", .Text = "FS TIP WEDGE"}
-        Me.TOG_FE_DEFORMED_MESH = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FE_DEFORMED_MESH", .Text = "FE DEFORMED MESH"}
-        Me.TOG_FE_YIELD_POINTS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FE_YIELD_POINTS", .Text = "FE YIELD POINTS"}
+        Me.TOG_FE_DEFORMED_MESH = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FE_DEFORMED_MESH", .Text = "FE DEFORMED MESH", .Tag = FEM_Plotter.RES_DEFORMATION}
+        Me.TOG_FE_YIELD_POINTS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FE_YIELD_POINTS", .Text = "FE YIELD POINTS", .Tag = FEM_Plotter.RES_YIELDEDELEMENTS}
         Me.BTN_CheckUpdates = New Elegant.Ui.Button() With {.Name = "BTN_CheckUpdates", .Text = "CheckUpdates"}
         Me.RBTM_STR_Standard_1_CAN = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_1_CAN", .Text = "STR Standard 1 CAN"}
         Me.SeparatorDM = New Elegant.Ui.Separator() With {.Name = "SeparatorDM"}
@@ -1048,7 +1048,7 @@ Partial Class DeepMainElegant
         Me.BTN_Calc3D_Settings = New Elegant.Ui.Button() With {.Name = "BTN_Calc3D_Settings", .Text = "Calc3D Settings"}
         Me.BTN_Drive_WMATA = New Elegant.Ui.Button() With {.Name = "BTN_Drive_WMATA", .Text = "Drive WMATA"}
         Me.Separator110 = New Elegant.Ui.Separator() With {.Name = "Separator110"}
-        Me.BTN_LEM_WMATA = New Elegant.Ui.Button() With {.Name = "BTN_LEM_WMATA", .Text = "LEM WMATA"}
+        Me.BTN_LEM_WMATA = New Elegant.Ui.Button() With {.Name = "BTN_LEM_WMATA", .Text = "LEM WMATA", .Tag = 4}
         Me.MNU_UseRightWall = New Elegant.Ui.SplitButton() With {.Name = "MNU_UseRightWall", .Text = "UseRightWall"}
         Me.PopupMenu70 = New Elegant.Ui.PopupMenu()
         Me.BTN_ADD_WALLRIGHT = New Elegant.Ui.Button() With {.Name = "BTN_ADD_WALLRIGHT", .Text = "ADD WALLRIGHT"}
@@ -1066,7 +1066,7 @@ Partial Class DeepMainElegant
         Me.Separator115 = New Elegant.Ui.Separator() With {.Name = "Separator115"}
         Me.BTN_PassiveSofteningOpt = New Elegant.Ui.Button() With {.Name = "BTN_PassiveSofteningOpt", .Text = "PassiveSofteningOpt"}
         Me.TOG_ADD_TRAIN_LOAD = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ADD_TRAIN_LOAD", .Text = "ADD TRAIN LOAD"}
-        Me.TOG_FEM_Uexcess = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_Uexcess", .Text = "FEM Uexcess"}
+        Me.TOG_FEM_Uexcess = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_Uexcess", .Text = "FEM Uexcess", .Tag = FEM_Plotter.RES_WATER_EXCESPOREPRESSURE}
         Me.Separator116 = New Elegant.Ui.Separator() With {.Name = "Separator116"}
         Me.BTN_EditBearingPlates = New Elegant.Ui.Button() With {.Name = "BTN_EditBearingPlates", .Text = "EditBearingPlates"}
         Me.TimerVoice = New System.Windows.Forms.Timer()
@@ -1245,10 +1245,10 @@ Partial Class DeepMainElegant
         Me.Separator141 = New Elegant.Ui.Separator() With {.Name = "Separator141"}
         Me.DRP_INCL_CONTOURS = New Elegant.Ui.DropDown() With {.Name = "DRP_INCL_CONTOURS", .Text = "INCL CONTOURS"}
         Me.PopupMenu77 = New Elegant.Ui.PopupMenu()
-        Me.TOG_INCL_CONT_NONE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_INCL_CONT_NONE", .Text = "INCL CONT NONE"}
-        Me.TOG_INCL_CONT_POLAR = New Elegant.Ui.ToggleButton() With {.Name = "TOG_INCL_CONT_POLAR", .Text = "INCL CONT POLAR"}
-        Me.TOG_INCL_CONT_X = New Elegant.Ui.ToggleButton() With {.Name = "TOG_INCL_CONT_X", .Text = "INCL CONT X"}
-        Me.TOG_INCL_CONT_Y = New Elegant.Ui.ToggleButton() With {.Name = "TOG_INCL_CONT_Y", .Text = "INCL CONT Y"}
+        Me.TOG_INCL_CONT_NONE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_INCL_CONT_NONE", .Text = "INCL CONT NONE", .Tag = 0}
+        Me.TOG_INCL_CONT_POLAR = New Elegant.Ui.ToggleButton() With {.Name = "TOG_INCL_CONT_POLAR", .Text = "INCL CONT POLAR", .Tag = 1}
+        Me.TOG_INCL_CONT_X = New Elegant.Ui.ToggleButton() With {.Name = "TOG_INCL_CONT_X", .Text = "INCL CONT X", .Tag = 2}
+        Me.TOG_INCL_CONT_Y = New Elegant.Ui.ToggleButton() With {.Name = "TOG_INCL_CONT_Y", .Text = "INCL CONT Y", .Tag = 3}
         Me.SPLT_SENSOR_RESULTS = New Elegant.Ui.SplitButton() With {.Name = "SPLT_SENSOR_RESULTS", .Text = "SENSOR RESULTS"}
         Me.Separator142b = New Elegant.Ui.Separator() With {.Name = "Separator142b"}
         Me.Separator142C = New Elegant.Ui.Separator() With {.Name = "Separator142C"}
@@ -1318,10 +1318,10 @@ Partial Class DeepMainElegant
         Me.SPLT_SurfaceElevations = New Elegant.Ui.SplitButton() With {.Name = "SPLT_SurfaceElevations", .Text = "SurfaceElevations"}
         Me.PopupMenu82 = New Elegant.Ui.PopupMenu()
         Me.Separator145a = New Elegant.Ui.Separator() With {.Name = "Separator145a"}
-        Me.TOG_SURFACEEL_DO_NOTSHOW = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SURFACEEL_DO_NOTSHOW", .Text = "SURFACEEL DO NOTSHOW"}
-        Me.TOG_SURFACEEL_SHADED_CONTOURS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SURFACEEL_SHADED_CONTOURS", .Text = "SURFACEEL SHADED CONTOURS"}
-        Me.TOG_SURFACEEL_CONTOURS_ONLY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SURFACEEL_CONTOURS_ONLY", .Text = "SURFACEEL CONTOURS ONLY"}
-        Me.TOG_SURFACEEL_SHADES_CONTOURS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SURFACEEL_SHADES_CONTOURS", .Text = "SURFACEEL SHADES CONTOURS"}
+        Me.TOG_SURFACEEL_DO_NOTSHOW = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SURFACEEL_DO_NOTSHOW", .Text = "SURFACEEL DO NOTSHOW", .Tag = 0}
+        Me.TOG_SURFACEEL_SHADED_CONTOURS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SURFACEEL_SHADED_CONTOURS", .Text = "SURFACEEL SHADED CONTOURS", .Tag = 1}
+        Me.TOG_SURFACEEL_CONTOURS_ONLY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SURFACEEL_CONTOURS_ONLY", .Text = "SURFACEEL CONTOURS ONLY", .Tag = 2}
+        Me.TOG_SURFACEEL_SHADES_CONTOURS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SURFACEEL_SHADES_CONTOURS", .Text = "SURFACEEL SHADES CONTOURS", .Tag = 3}
         Me.Separator145c = New Elegant.Ui.Separator() With {.Name = "Separator145c"}
         Me.TOG_SURFACEEL_POINTS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SURFACEEL_POINTS", .Text = "SURFACEEL POINTS"}
         Me.BTN_GenSoilZoneWiz = New Elegant.Ui.Button() With {.Name = "BTN_GenSoilZoneWiz", .Text = "GenSoilZoneWiz"}
@@ -1330,7 +1330,7 @@ Partial Class DeepMainElegant
         Me.BTN_TopoReportInstances = New Elegant.Ui.Button() With {.Name = "BTN_TopoReportInstances", .Text = "TopoReportInstances"}
         Me.Separator145AASD = New Elegant.Ui.Separator() With {.Name = "Separator145AASD"}
         Me.BTN_TOPO_AlertSets = New Elegant.Ui.Button() With {.Name = "BTN_TOPO_AlertSets", .Text = "TOPO AlertSets"}
-        Me.TOG_INCL_CONT_SETTLEMENT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_INCL_CONT_SETTLEMENT", .Text = "INCL CONT SETTLEMENT"}
+        Me.TOG_INCL_CONT_SETTLEMENT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_INCL_CONT_SETTLEMENT", .Text = "INCL CONT SETTLEMENT", .Tag = 4}
         Me.TOG_INCL_CONTOURS_INCLUDETOPO = New Elegant.Ui.ToggleButton() With {.Name = "TOG_INCL_CONTOURS_INCLUDETOPO", .Text = "INCL CONTOURS INCLUDETOPO"}
         Me.TOG_INCL_CONTOURS_INCLUDE_INCL = New Elegant.Ui.ToggleButton() With {.Name = "TOG_INCL_CONTOURS_INCLUDE_INCL", .Text = "INCL CONTOURS INCLUDE INCL"}
         Me.Separator145t1 = New Elegant.Ui.Separator() With {.Name = "Separator145t1"}
@@ -1338,12 +1338,12 @@ Partial Class DeepMainElegant
         Me.DRP_TOPO_DS_VIEW = New Elegant.Ui.DropDown() With {.Name = "DRP_TOPO_DS_VIEW", .Text = "TOPO DS VIEW"}
         Me.PopupMenu83 = New Elegant.Ui.PopupMenu()
         Me.TOG_TOPO_DS_VIEW_CLEAR = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TOPO_DS_VIEW_CLEAR", .Text = "TOPO DS VIEW CLEAR"}
-        Me.TOG_TOPO_DS_VIEW_Dxyz = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TOPO_DS_VIEW_Dxyz", .Text = "TOPO DS VIEW Dxyz"}
-        Me.TOG_TOPO_DS_VIEW_DxDS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TOPO_DS_VIEW_DxDS", .Text = "TOPO DS VIEW DxDS"}
-        Me.TOG_TOPO_DS_VIEW_Dxy = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TOPO_DS_VIEW_Dxy", .Text = "TOPO DS VIEW Dxy"}
-        Me.TOG_TOPO_DS_VIEW_Dz = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TOPO_DS_VIEW_Dz", .Text = "TOPO DS VIEW Dz"}
-        Me.TOG_TOPO_DS_VIEW_Dx = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TOPO_DS_VIEW_Dx", .Text = "TOPO DS VIEW Dx"}
-        Me.TOG_TOPO_DS_VIEW_Dy = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TOPO_DS_VIEW_Dy", .Text = "TOPO DS VIEW Dy"}
+        Me.TOG_TOPO_DS_VIEW_Dxyz = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TOPO_DS_VIEW_Dxyz", .Text = "TOPO DS VIEW Dxyz", .Tag = TopoPointConnectorDS.Result_Dxyz}
+        Me.TOG_TOPO_DS_VIEW_DxDS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TOPO_DS_VIEW_DxDS", .Text = "TOPO DS VIEW DxDS", .Tag = TopoPointConnectorDS.Result_DxDS}
+        Me.TOG_TOPO_DS_VIEW_Dxy = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TOPO_DS_VIEW_Dxy", .Text = "TOPO DS VIEW Dxy", .Tag = TopoPointConnectorDS.Result_Dxy}
+        Me.TOG_TOPO_DS_VIEW_Dz = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TOPO_DS_VIEW_Dz", .Text = "TOPO DS VIEW Dz", .Tag = TopoPointConnectorDS.Result_Dz}
+        Me.TOG_TOPO_DS_VIEW_Dx = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TOPO_DS_VIEW_Dx", .Text = "TOPO DS VIEW Dx", .Tag = TopoPointConnectorDS.Result_Dx}
+        Me.TOG_TOPO_DS_VIEW_Dy = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TOPO_DS_VIEW_Dy", .Text = "TOPO DS VIEW Dy", .Tag = TopoPointConnectorDS.Result_Dy}
         Me.Separator145 = New Elegant.Ui.Separator() With {.Name = "Separator145"}
         Me.TOG_TOPO_STORE_DS_GRAPHS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TOPO_STORE_DS_GRAPHS", .Text = "TOPO STORE DS GRAPHS"}
         Me.Separator146 = New Elegant.Ui.Separator() With {.Name = "Separator146"}
@@ -1352,9 +1352,9 @@ Partial Class DeepMainElegant
         Me.TOG_DS_ForceKaFactorAASHTO = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DS_ForceKaFactorAASHTO", .Text = "DS ForceKaFactorAASHTO"}
         Me.SPLT_BuildingDamageCost = New Elegant.Ui.SplitButton() With {.Name = "SPLT_BuildingDamageCost", .Text = "BuildingDamageCost"}
         Me.PopupMenu84 = New Elegant.Ui.PopupMenu()
-        Me.TOG_Damage_Cost_Do_NotPerform = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Damage_Cost_Do_NotPerform", .Text = "Damage Cost Do NotPerform"}
+        Me.TOG_Damage_Cost_Do_NotPerform = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Damage_Cost_Do_NotPerform", .Text = "Damage Cost Do NotPerform", .Tag = 0}
         Me.Separator148 = New Elegant.Ui.Separator() With {.Name = "Separator148"}
-        Me.TOG_Damage_Cost_Perform = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Damage_Cost_Perform", .Text = "Damage Cost Perform"}
+        Me.TOG_Damage_Cost_Perform = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Damage_Cost_Perform", .Text = "Damage Cost Perform", .Tag = 1}
         Me.BTN_DamageCost_selectProfile = New Elegant.Ui.Button() With {.Name = "BTN_DamageCost_selectProfile", .Text = "DamageCost selectProfile"}
         Me.Separator149 = New Elegant.Ui.Separator() With {.Name = "Separator149"}
         Me.BTN_DamageCostCalculateNow = New Elegant.Ui.Button() With {.Name = "BTN_DamageCostCalculateNow", .Text = "DamageCostCalculateNow"}
@@ -1365,11 +1365,11 @@ Partial Class DeepMainElegant
         Me.BTN_EXT_DamageIgnore = New Elegant.Ui.Button() With {.Name = "BTN_EXT_DamageIgnore", .Text = "EXT DamageIgnore"}
         Me.DRP_DAMAGE_COST_CONTOURS = New Elegant.Ui.DropDown() With {.Name = "DRP_DAMAGE_COST_CONTOURS", .Text = "DAMAGE COST CONTOURS"}
         Me.PopupMenu85 = New Elegant.Ui.PopupMenu()
-        Me.TOG_DAMAGE_COST_CONTOUR_NONE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DAMAGE_COST_CONTOUR_NONE", .Text = "DAMAGE COST CONTOUR NONE"}
-        Me.TOG_DAMAGE_COST_CONTOUR_AVERAGE_UNIT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DAMAGE_COST_CONTOUR_AVERAGE_UNIT", .Text = "DAMAGE COST CONTOUR AVERAGE UNIT"}
-        Me.TOG_DAMAGE_COST_CONTOUR_COST95 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DAMAGE_COST_CONTOUR_COST95", .Text = "DAMAGE COST CONTOUR COST95"}
-        Me.TOG_DAMAGE_COST_CONTOUR_TOTAL = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DAMAGE_COST_CONTOUR_TOTAL", .Text = "DAMAGE COST CONTOUR TOTAL"}
-        Me.TOG_DAMAGE_COST_CONTOUR_TOTAL_95 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DAMAGE_COST_CONTOUR_TOTAL_95", .Text = "DAMAGE COST CONTOUR TOTAL 95"}
+        Me.TOG_DAMAGE_COST_CONTOUR_NONE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DAMAGE_COST_CONTOUR_NONE", .Text = "DAMAGE COST CONTOUR NONE", .Tag = BuildingDamageCostAnalysisSettings.ContourResults_None}
+        Me.TOG_DAMAGE_COST_CONTOUR_AVERAGE_UNIT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DAMAGE_COST_CONTOUR_AVERAGE_UNIT", .Text = "DAMAGE COST CONTOUR AVERAGE UNIT", .Tag = BuildingDamageCostAnalysisSettings.ContourResults_Cost_Average}
+        Me.TOG_DAMAGE_COST_CONTOUR_COST95 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DAMAGE_COST_CONTOUR_COST95", .Text = "DAMAGE COST CONTOUR COST95", .Tag = BuildingDamageCostAnalysisSettings.ContourResults_Cost_95}
+        Me.TOG_DAMAGE_COST_CONTOUR_TOTAL = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DAMAGE_COST_CONTOUR_TOTAL", .Text = "DAMAGE COST CONTOUR TOTAL", .Tag = BuildingDamageCostAnalysisSettings.ContourResults_Total_Cost}
+        Me.TOG_DAMAGE_COST_CONTOUR_TOTAL_95 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DAMAGE_COST_CONTOUR_TOTAL_95", .Text = "DAMAGE COST CONTOUR TOTAL 95", .Tag = BuildingDamageCostAnalysisSettings.ContourResults_Total_Cost_95}
         Me.Separator152BB = New Elegant.Ui.Separator() With {.Name = "Separator152BB"}
         Me.BTN_Extruded_STR_AdjustEL = New Elegant.Ui.Button() With {.Name = "BTN_Extruded_STR_AdjustEL", .Text = "Extruded STR AdjustEL"}
         Me.BTN_TOPO_AdjustWallPer = New Elegant.Ui.Button() With {.Name = "BTN_TOPO_AdjustWallPer", .Text = "TOPO AdjustWallPer"}
@@ -1395,7 +1395,7 @@ Partial Class DeepMainElegant
         Me.Separator153 = New Elegant.Ui.Separator() With {.Name = "Separator153"}
         Me.Separator152 = New Elegant.Ui.Separator() With {.Name = "Separator152"}
         Me.TOG_GEN_DS_FROM_3D_EMBANKMENT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_GEN_DS_FROM_3D_EMBANKMENT", .Text = "GEN DS FROM 3D EMBANKMENT"}
-        Me.TOG_DAMAGE_COST_CONTOUR_CATEGORY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DAMAGE_COST_CONTOUR_CATEGORY", .Text = "DAMAGE COST CONTOUR CATEGORY"}
+        Me.TOG_DAMAGE_COST_CONTOUR_CATEGORY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DAMAGE_COST_CONTOUR_CATEGORY", .Text = "DAMAGE COST CONTOUR CATEGORY", .Tag = BuildingDamageCostAnalysisSettings.ContourResults_DamageCategory}
         Me.TOG_ADD_SUBWAY_STATION = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ADD_SUBWAY_STATION", .Text = "ADD SUBWAY STATION"}
         Me.RibbonTab3D = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTab3D", .Text = "3D"}
         Me.RibbonGroupMAP = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupMAP", .Text = "Map and buildings"}
@@ -1434,7 +1434,7 @@ Partial Class DeepMainElegant
         Me.SplitButton2 = New Elegant.Ui.SplitButton() With {.Name = "SplitButton2", .Text = "SplitButton2"}
         Me.PopupMenu90 = New Elegant.Ui.PopupMenu()
         Me.ToggleButton2 = New Elegant.Ui.ToggleButton() With {.Name = "ToggleButton2", .Text = "gleButton2"}
-        Me.TOG_UTL_CONTOURS_DZ = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UTL_CONTOURS_DZ", .Text = "UTL CONTOURS DZ"}
+        Me.TOG_UTL_CONTOURS_DZ = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UTL_CONTOURS_DZ", .Text = "UTL CONTOURS DZ", .Tag = LineResults3d.Contour_Settlement}
         Me.BTN_tunnelWizard = New Elegant.Ui.Button() With {.Name = "BTN_tunnelWizard", .Text = "tunnelWizard"}
         Me.CBX_SupportLevels = New Elegant.Ui.ComboBox() With {.Name = "CBX_SupportLevels"}
         Me.BTN_TUNNEL_SETTL_3D_OPTS = New Elegant.Ui.Button() With {.Name = "BTN_TUNNEL_SETTL_3D_OPTS", .Text = "TUNNEL SETTL 3D OPTS"}
@@ -1463,9 +1463,9 @@ Partial Class DeepMainElegant
         Me.TOG_HIDE_EXTRUDED_STRUCTURES = New Elegant.Ui.ToggleButton() With {.Name = "TOG_HIDE_EXTRUDED_STRUCTURES", .Text = "HIDE EXTRUDED STRUCTURES"}
         Me.DRP_FEM_q = New Elegant.Ui.DropDown() With {.Name = "DRP_FEM_q", .Text = "FEM q"}
         Me.PopupMenu93 = New Elegant.Ui.PopupMenu()
-        Me.TOG_FEMQ_qx = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMQ_qx", .Text = "FEMQ qx"}
-        Me.TOG_FEMQ_qy = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMQ_qy", .Text = "FEMQ qy"}
-        Me.TOG_FEMQ_absq = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMQ_absq", .Text = "FEMQ absq"}
+        Me.TOG_FEMQ_qx = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMQ_qx", .Text = "FEMQ qx", .Tag = FEM_Plotter.RES_Qx}
+        Me.TOG_FEMQ_qy = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMQ_qy", .Text = "FEMQ qy", .Tag = FEM_Plotter.RES_Qy}
+        Me.TOG_FEMQ_absq = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMQ_absq", .Text = "FEMQ absq", .Tag = FEM_Plotter.RES_Qabs}
         Me.RBTN_Results_CPHI = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_CPHI", .Text = "CPHI"}
         Me.DRP_FEM_sprin = New Elegant.Ui.DropDown() With {.Name = "DRP_FEM_sprin", .Text = "FEM sprin"}
         Me.PopupMenu94 = New Elegant.Ui.PopupMenu()
@@ -1479,17 +1479,17 @@ Partial Class DeepMainElegant
         Me.TOG_DRAW_FE_ShowNodes = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_FE_ShowNodes", .Text = "DRAW FE ShowNodes"}
         Me.Separator139BCC = New Elegant.Ui.Separator() With {.Name = "Separator139BCC"}
         Me.TOG_RT_BC_IncludeMsoilRESX = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RT_BC_IncludeMsoilRESX", .Text = "RT BC IncludeMsoilRESX"}
-        Me.TOG_FEM_normu = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_normu", .Text = "FEM normu"}
+        Me.TOG_FEM_normu = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_normu", .Text = "FEM normu", .Tag = FEM_Plotter.RES_abs_DU}
         Me.BTN_SuProfileList = New Elegant.Ui.Button() With {.Name = "BTN_SuProfileList", .Text = "SuProfileList"}
         Me.BTN_SuProfileAssign = New Elegant.Ui.Button() With {.Name = "BTN_SuProfileAssign", .Text = "SuProfileAssign"}
-        Me.BTN_STRC_IS800_2007 = New Elegant.Ui.Button() With {.Name = "BTN_STRC_IS800_2007", .Text = "STRC IS800 2007"}
+        Me.BTN_STRC_IS800_2007 = New Elegant.Ui.Button() With {.Name = "BTN_STRC_IS800_2007", .Text = "STRC IS800 2007", .Tag = 18}
         Me.Separator139 = New Elegant.Ui.Separator() With {.Name = "Separator139"}
-        Me.TOG_UTL_CONTOURS_axialStrain = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UTL_CONTOURS_axialStrain", .Text = "UTL CONTOURS axialStrain"}
-        Me.TOG_UTL_CONTOURS_ShearStrainV = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UTL_CONTOURS_ShearStrainV", .Text = "UTL CONTOURS ShearStrainV"}
-        Me.TOG_UTL_CONTOURS_ShearStrainH = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UTL_CONTOURS_ShearStrainH", .Text = "UTL CONTOURS ShearStrainH"}
-        Me.TOG_UTL_CONTOURS_ShearStrainCOMB = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UTL_CONTOURS_ShearStrainCOMB", .Text = "UTL CONTOURS ShearStrainCOMB"}
+        Me.TOG_UTL_CONTOURS_axialStrain = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UTL_CONTOURS_axialStrain", .Text = "UTL CONTOURS axialStrain", .Tag = LineResults3d.Contour_AxialStrain}
+        Me.TOG_UTL_CONTOURS_ShearStrainV = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UTL_CONTOURS_ShearStrainV", .Text = "UTL CONTOURS ShearStrainV", .Tag = LineResults3d.Contour_ShearStrainVertical}
+        Me.TOG_UTL_CONTOURS_ShearStrainH = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UTL_CONTOURS_ShearStrainH", .Text = "UTL CONTOURS ShearStrainH", .Tag = LineResults3d.Contour_ShearStrainHorizontal}
+        Me.TOG_UTL_CONTOURS_ShearStrainCOMB = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UTL_CONTOURS_ShearStrainCOMB", .Text = "UTL CONTOURS ShearStrainCOMB", .Tag = LineResults3d.Contour_ShearStrainCombined}
         Me.BTN_DAMAGE_UTIL_ONLY = New Elegant.Ui.Button() With {.Name = "BTN_DAMAGE_UTIL_ONLY", .Text = "DAMAGE UTIL ONLY"}
-        Me.TOG_UTL_CONTOURS_DAMAGESCORE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UTL_CONTOURS_DAMAGESCORE", .Text = "UTL CONTOURS DAMAGESCORE"}
+        Me.TOG_UTL_CONTOURS_DAMAGESCORE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UTL_CONTOURS_DAMAGESCORE", .Text = "UTL CONTOURS DAMAGESCORE", .Tag = LineResults3d.Contour_DamageScore}
         Me.SPLT_UTIL_DAMAGE_CLASS = New Elegant.Ui.SplitButton() With {.Name = "SPLT_UTIL_DAMAGE_CLASS", .Text = "UTIL DAMAGE CLASS"}
         Me.PopupMenu96 = New Elegant.Ui.PopupMenu()
         Me.BTN_UTL_PROF_EDIT = New Elegant.Ui.Button() With {.Name = "BTN_UTL_PROF_EDIT", .Text = "UTL PROF EDIT"}
@@ -1513,8 +1513,8 @@ Partial Class DeepMainElegant
         Me.SeparatorTRV = New Elegant.Ui.Separator() With {.Name = "SeparatorTRV"}
         Me.SPLT_TRANSPORT_RESULTS = New Elegant.Ui.SplitButton() With {.Name = "SPLT_TRANSPORT_RESULTS", .Text = "TRANSPORT RESULTS"}
         Me.PopupMenu99 = New Elegant.Ui.PopupMenu()
-        Me.TOG_TRANSPORT_None = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TRANSPORT_None", .Text = "TRANSPORT None"}
-        Me.TOG_TRANSPORT_SERVICELEVEL = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TRANSPORT_SERVICELEVEL", .Text = "TRANSPORT SERVICELEVEL"}
+        Me.TOG_TRANSPORT_None = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TRANSPORT_None", .Text = "TRANSPORT None", .Tag = 0}
+        Me.TOG_TRANSPORT_SERVICELEVEL = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TRANSPORT_SERVICELEVEL", .Text = "TRANSPORT SERVICELEVEL", .Tag = 1}
         Me.Separator156 = New Elegant.Ui.Separator() With {.Name = "Separator156"}
         Me.TOG_TRANSPORT_VIEWROUTES = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TRANSPORT_VIEWROUTES", .Text = "TRANSPORT VIEWROUTES"}
         Me.TOG_ARCH_ALL_DS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ARCH_ALL_DS", .Text = "ARCH ALL DS"}
@@ -1523,8 +1523,8 @@ Partial Class DeepMainElegant
         Me.BTN_WALESEG_RECONNECT = New Elegant.Ui.Button() With {.Name = "BTN_WALESEG_RECONNECT", .Text = "WALESEG RECONNECT"}
         Me.DRP_SETTLVIEW_OPT = New Elegant.Ui.DropDown() With {.Name = "DRP_SETTLVIEW_OPT", .Text = "SETTLVIEW OPT"}
         Me.PopupMenu100 = New Elegant.Ui.PopupMenu()
-        Me.TOG_SETTL_3D_NO_PT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SETTL_3D_NO_PT", .Text = "SETTL 3D NO PT"}
-        Me.TOG_SETTL_3D_SHOW_DV = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SETTL_3D_SHOW_DV", .Text = "SETTL 3D SHOW DV"}
+        Me.TOG_SETTL_3D_NO_PT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SETTL_3D_NO_PT", .Text = "SETTL 3D NO PT", .Tag = 0}
+        Me.TOG_SETTL_3D_SHOW_DV = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SETTL_3D_SHOW_DV", .Text = "SETTL 3D SHOW DV", .Tag = 1}
         Me.TOG_MoveMapRef = New Elegant.Ui.ToggleButton() With {.Name = "TOG_MoveMapRef", .Text = "MoveMapRef"}
         Me.BTN_TRASPO_BASIC_CALC = New Elegant.Ui.Button() With {.Name = "BTN_TRASPO_BASIC_CALC", .Text = "TRASPO BASIC CALC"}
         Me.Separator158 = New Elegant.Ui.Separator() With {.Name = "Separator158"}
@@ -1557,18 +1557,18 @@ Partial Class DeepMainElegant
         Me.Separator161GR = New Elegant.Ui.Separator() With {.Name = "Separator161GR"}
         Me.GRP_GRAV_ROT_FS = New Elegant.Ui.DropDown() With {.Name = "GRP_GRAV_ROT_FS", .Text = "GRP GRAV ROT FS"}
         Me.PopupMenu102 = New Elegant.Ui.PopupMenu()
-        Me.TOG_GRV_SUP_0 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_GRV_SUP_0", .Text = "GRV SUP 0"}
-        Me.TOG_GRV_SUP_1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_GRV_SUP_1", .Text = "GRV SUP 1"}
-        Me.TOG_GRV_SUP_2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_GRV_SUP_2", .Text = "GRV SUP 2"}
+        Me.TOG_GRV_SUP_0 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_GRV_SUP_0", .Text = "GRV SUP 0", .Tag = CInt(MSE_WALL_SUP_MOMENTS.NONE)}
+        Me.TOG_GRV_SUP_1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_GRV_SUP_1", .Text = "GRV SUP 1", .Tag = CInt(MSE_WALL_SUP_MOMENTS.APPLY)}
+        Me.TOG_GRV_SUP_2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_GRV_SUP_2", .Text = "GRV SUP 2", .Tag = CInt(MSE_WALL_SUP_MOMENTS.K0andKa)}
         Me.DRP_MSE_Sliding = New Elegant.Ui.DropDown() With {.Name = "DRP_MSE_Sliding", .Text = "MSE Sliding"}
         Me.PopupMenu103 = New Elegant.Ui.PopupMenu()
-        Me.TOG_MSE_SLIDE_0 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_MSE_SLIDE_0", .Text = "MSE SLIDE 0"}
-        Me.TOG_MSE_SLIDE_1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_MSE_SLIDE_1", .Text = "MSE SLIDE 1"}
+        Me.TOG_MSE_SLIDE_0 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_MSE_SLIDE_0", .Text = "MSE SLIDE 0", .Tag = CInt(MSE_SLIDING_METHOD.FHWA)}
+        Me.TOG_MSE_SLIDE_1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_MSE_SLIDE_1", .Text = "MSE SLIDE 1", .Tag = CInt(MSE_SLIDING_METHOD.NCMA)}
         Me.Separator161MSE = New Elegant.Ui.Separator() With {.Name = "Separator161MSE"}
         Me.DRP_MSE_BEARING = New Elegant.Ui.DropDown() With {.Name = "DRP_MSE_BEARING", .Text = "MSE BEARING"}
         Me.PopupMenu104 = New Elegant.Ui.PopupMenu()
-        Me.TOG_MSE_BEARING_0 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_MSE_BEARING_0", .Text = "MSE BEARING 0"}
-        Me.TOG_MSE_BEARING_1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_MSE_BEARING_1", .Text = "MSE BEARING 1"}
+        Me.TOG_MSE_BEARING_0 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_MSE_BEARING_0", .Text = "MSE BEARING 0", .Tag = CInt(MSE_BEARING_METHOD.NCMA_LONG)}
+        Me.TOG_MSE_BEARING_1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_MSE_BEARING_1", .Text = "MSE BEARING 1", .Tag = CInt(MSE_BEARING_METHOD.NCMA_SHORT)}
         Me.TOG_GRAVITY_AVERAGE_BEARING_STRESS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_GRAVITY_AVERAGE_BEARING_STRESS", .Text = "GRAVITY AVERAGE BEARING STRESS"}
         Me.BTN_EXTR_STR_REGEN_WALLS = New Elegant.Ui.Button() With {.Name = "BTN_EXTR_STR_REGEN_WALLS", .Text = "EXTR STR REGEN WALLS"}
         Me.TOG_Draw_PointsOfInterest = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Draw_PointsOfInterest", .Text = "Draw PointsOfInterest"}
@@ -1695,35 +1695,35 @@ Partial Class DeepMainElegant
         Me.SplitButton3 = New Elegant.Ui.SplitButton() With {.Name = "SplitButton3", .Text = "SplitButton3"}
         Me.SPLT_RES_FEM3D_WALLS = New Elegant.Ui.SplitButton() With {.Name = "SPLT_RES_FEM3D_WALLS", .Text = "RES FEM3D WALLS"}
         Me.PopupMenu113 = New Elegant.Ui.PopupMenu()
-        Me.TOG_RESFEM_SOIL_NONE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_NONE", .Text = "RESFEM SOIL NONE"}
+        Me.TOG_RESFEM_SOIL_NONE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_NONE", .Text = "RESFEM SOIL NONE", .Tag = -1}
         Me.Separator168 = New Elegant.Ui.Separator() With {.Name = "Separator168"}
-        Me.TOG_RESFEM_SOIL_Sxx = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_Sxx", .Text = "RESFEM SOIL Sxx"}
-        Me.TOG_RESFEM_SOIL_SYY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_SYY", .Text = "RESFEM SOIL SYY"}
-        Me.TOG_RESFEM_SOIL_SZZ = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_SZZ", .Text = "RESFEM SOIL SZZ"}
+        Me.TOG_RESFEM_SOIL_Sxx = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_Sxx", .Text = "RESFEM SOIL Sxx", .Tag = 0}
+        Me.TOG_RESFEM_SOIL_SYY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_SYY", .Text = "RESFEM SOIL SYY", .Tag = 1}
+        Me.TOG_RESFEM_SOIL_SZZ = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_SZZ", .Text = "RESFEM SOIL SZZ", .Tag = 2}
         Me.Separator169 = New Elegant.Ui.Separator() With {.Name = "Separator169"}
         Me.TOG_RESFEM_SOIL_txx = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_txx", .Text = "RESFEM SOIL txx"}
         Me.TOG_RESFEM_SOIL_TYY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_TYY", .Text = "RESFEM SOIL TYY"}
-        Me.TOG_RESFEM_SOIL_TYZ = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_TYZ", .Text = "RESFEM SOIL TYZ"}
+        Me.TOG_RESFEM_SOIL_TYZ = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_TYZ", .Text = "RESFEM SOIL TYZ", .Tag = 5}
         Me.Separator170 = New Elegant.Ui.Separator() With {.Name = "Separator170"}
-        Me.TOG_RESFEM_SOIL_DX = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_DX", .Text = "RESFEM SOIL DX"}
-        Me.TOG_RESFEM_SOIL_DYY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_DYY", .Text = "RESFEM SOIL DYY"}
-        Me.TOG_RESFEM_SOIL_DZZ = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_DZZ", .Text = "RESFEM SOIL DZZ"}
+        Me.TOG_RESFEM_SOIL_DX = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_DX", .Text = "RESFEM SOIL DX", .Tag = 6}
+        Me.TOG_RESFEM_SOIL_DYY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_DYY", .Text = "RESFEM SOIL DYY", .Tag = 7}
+        Me.TOG_RESFEM_SOIL_DZZ = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_DZZ", .Text = "RESFEM SOIL DZZ", .Tag = 8}
         Me.PopupMenu114 = New Elegant.Ui.PopupMenu()
-        Me.TOG_RESFEM3_SUP_NONE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_NONE", .Text = "RESFEM3 SUP NONE"}
+        Me.TOG_RESFEM3_SUP_NONE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_NONE", .Text = "RESFEM3 SUP NONE", .Tag = -1}
         Me.Separator171 = New Elegant.Ui.Separator() With {.Name = "Separator171"}
-        Me.TOG_RESFEM3_SUP_AXIAL = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_AXIAL", .Text = "RESFEM3 SUP AXIAL"}
+        Me.TOG_RESFEM3_SUP_AXIAL = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_AXIAL", .Text = "RESFEM3 SUP AXIAL", .Tag = 0}
         Me.Separator173 = New Elegant.Ui.Separator() With {.Name = "Separator173"}
-        Me.TOG_RESFEM3_SUP_Qy = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_Qy", .Text = "RESFEM3 SUP Qy"}
-        Me.TOG_RESFEM3_SUP_SHEAR_Qz = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_SHEAR_Qz", .Text = "RESFEM3 SUP SHEAR Qz"}
+        Me.TOG_RESFEM3_SUP_Qy = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_Qy", .Text = "RESFEM3 SUP Qy", .Tag = 1}
+        Me.TOG_RESFEM3_SUP_SHEAR_Qz = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_SHEAR_Qz", .Text = "RESFEM3 SUP SHEAR Qz", .Tag = 2}
         Me.Separator172 = New Elegant.Ui.Separator() With {.Name = "Separator172"}
-        Me.TOG_RESFEM3_SUP_TORSION = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_TORSION", .Text = "RESFEM3 SUP TORSION"}
+        Me.TOG_RESFEM3_SUP_TORSION = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_TORSION", .Text = "RESFEM3 SUP TORSION", .Tag = 3}
         Me.Separator174 = New Elegant.Ui.Separator() With {.Name = "Separator174"}
-        Me.TOG_RESFEM3_SUP_Mxx = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_Mxx", .Text = "RESFEM3 SUP Mxx"}
-        Me.TOG_RESFEM3_SUP_Myy = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_Myy", .Text = "RESFEM3 SUP Myy"}
+        Me.TOG_RESFEM3_SUP_Mxx = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_Mxx", .Text = "RESFEM3 SUP Mxx", .Tag = 4}
+        Me.TOG_RESFEM3_SUP_Myy = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_Myy", .Text = "RESFEM3 SUP Myy", .Tag = 5}
         Me.Separator175 = New Elegant.Ui.Separator() With {.Name = "Separator175"}
-        Me.TOG_RESFEM3_SUP_Uxx = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_Uxx", .Text = "RESFEM3 SUP Uxx"}
-        Me.TOG_RESFEM3_SUP_DYY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_DYY", .Text = "RESFEM3 SUP DYY"}
-        Me.TOG_RESFEM3_SUP_DZZ = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_DZZ", .Text = "RESFEM3 SUP DZZ"}
+        Me.TOG_RESFEM3_SUP_Uxx = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_Uxx", .Text = "RESFEM3 SUP Uxx", .Tag = 6}
+        Me.TOG_RESFEM3_SUP_DYY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_DYY", .Text = "RESFEM3 SUP DYY", .Tag = 7}
+        Me.TOG_RESFEM3_SUP_DZZ = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_DZZ", .Text = "RESFEM3 SUP DZZ", .Tag = 8}
         Me.Separator176 = New Elegant.Ui.Separator() With {.Name = "Separator176"}
         Me.SPLT_FEM3D_HIDE = New Elegant.Ui.SplitButton() With {.Name = "SPLT_FEM3D_HIDE", .Text = "FEM3D HIDE"}
         Me.PopupMenu115 = New Elegant.Ui.PopupMenu()
@@ -1740,30 +1740,30 @@ Partial Class DeepMainElegant
         Me.PopupMenu117 = New Elegant.Ui.PopupMenu()
         Me.BTN_FEM3D_SOIL_STRATA_EDIT = New Elegant.Ui.Button() With {.Name = "BTN_FEM3D_SOIL_STRATA_EDIT", .Text = "FEM3D SOIL STRATA EDIT"}
         Me.Separator181 = New Elegant.Ui.Separator() With {.Name = "Separator181"}
-        Me.TOG_RESFEM3_SUP_rx = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_rx", .Text = "RESFEM3 SUP rx"}
-        Me.TOG_RESFEM3_SUP_ry = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_ry", .Text = "RESFEM3 SUP ry"}
-        Me.TOG_RESFEM3_SUP_rz = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_rz", .Text = "RESFEM3 SUP rz"}
+        Me.TOG_RESFEM3_SUP_rx = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_rx", .Text = "RESFEM3 SUP rx", .Tag = 9}
+        Me.TOG_RESFEM3_SUP_ry = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_ry", .Text = "RESFEM3 SUP ry", .Tag = 10}
+        Me.TOG_RESFEM3_SUP_rz = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SUP_rz", .Text = "RESFEM3 SUP rz", .Tag = 11}
         Me.PopupMenu118 = New Elegant.Ui.PopupMenu()
-        Me.TOG_RESFEM3_SHELL_NONE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_NONE", .Text = "RESFEM3 SHELL NONE"}
+        Me.TOG_RESFEM3_SHELL_NONE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_NONE", .Text = "RESFEM3 SHELL NONE", .Tag = -1}
         Me.Separator177 = New Elegant.Ui.Separator() With {.Name = "Separator177"}
-        Me.TOG_RESFEM3_SHELL_s11 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_s11", .Text = "RESFEM3 SHELL s11"}
-        Me.TOG_RESFEM3_SHELL_s22 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_s22", .Text = "RESFEM3 SHELL s22"}
-        Me.TOG_RESFEM3_SHELL_s12 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_s12", .Text = "RESFEM3 SHELL s12"}
+        Me.TOG_RESFEM3_SHELL_s11 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_s11", .Text = "RESFEM3 SHELL s11", .Tag = 0}
+        Me.TOG_RESFEM3_SHELL_s22 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_s22", .Text = "RESFEM3 SHELL s22", .Tag = 1}
+        Me.TOG_RESFEM3_SHELL_s12 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_s12", .Text = "RESFEM3 SHELL s12", .Tag = 2}
         Me.Separator178 = New Elegant.Ui.Separator() With {.Name = "Separator178"}
-        Me.TOG_RESFEM3_SHELL_m11 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_m11", .Text = "RESFEM3 SHELL m11"}
-        Me.TOG_RESFEM3_SHELL_m22 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_m22", .Text = "RESFEM3 SHELL m22"}
-        Me.TOG_RESFEM3_SHELL_m12 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_m12", .Text = "RESFEM3 SHELL m12"}
+        Me.TOG_RESFEM3_SHELL_m11 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_m11", .Text = "RESFEM3 SHELL m11", .Tag = 3}
+        Me.TOG_RESFEM3_SHELL_m22 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_m22", .Text = "RESFEM3 SHELL m22", .Tag = 4}
+        Me.TOG_RESFEM3_SHELL_m12 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_m12", .Text = "RESFEM3 SHELL m12", .Tag = 5}
         Me.Separator179 = New Elegant.Ui.Separator() With {.Name = "Separator179"}
-        Me.TOG_RESFEM3_SHELL_q1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_q1", .Text = "RESFEM3 SHELL q1"}
-        Me.TOG_RESFEM3_SHELL_q2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_q2", .Text = "RESFEM3 SHELL q2"}
+        Me.TOG_RESFEM3_SHELL_q1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_q1", .Text = "RESFEM3 SHELL q1", .Tag = 6}
+        Me.TOG_RESFEM3_SHELL_q2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_q2", .Text = "RESFEM3 SHELL q2", .Tag = 7}
         Me.Separator180 = New Elegant.Ui.Separator() With {.Name = "Separator180"}
-        Me.TOG_RESFEM3_SHELL_ux = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_ux", .Text = "RESFEM3 SHELL ux"}
-        Me.TOG_RESFEM3_SHELL_uy = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_uy", .Text = "RESFEM3 SHELL uy"}
-        Me.TOG_RESFEM3_SHELL_uz = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_uz", .Text = "RESFEM3 SHELL uz"}
+        Me.TOG_RESFEM3_SHELL_ux = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_ux", .Text = "RESFEM3 SHELL ux", .Tag = 8}
+        Me.TOG_RESFEM3_SHELL_uy = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_uy", .Text = "RESFEM3 SHELL uy", .Tag = 9}
+        Me.TOG_RESFEM3_SHELL_uz = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_uz", .Text = "RESFEM3 SHELL uz", .Tag = 10}
         Me.Separator182 = New Elegant.Ui.Separator() With {.Name = "Separator182"}
-        Me.TOG_RESFEM3_SHELL_rx = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_rx", .Text = "RESFEM3 SHELL rx"}
-        Me.TOG_RESFEM3_SHELL_ry = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_ry", .Text = "RESFEM3 SHELL ry"}
-        Me.TOG_RESFEM3_SHELL_rz = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_rz", .Text = "RESFEM3 SHELL rz"}
+        Me.TOG_RESFEM3_SHELL_rx = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_rx", .Text = "RESFEM3 SHELL rx", .Tag = 11}
+        Me.TOG_RESFEM3_SHELL_ry = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_ry", .Text = "RESFEM3 SHELL ry", .Tag = 12}
+        Me.TOG_RESFEM3_SHELL_rz = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_rz", .Text = "RESFEM3 SHELL rz", .Tag = 13}
         Me.TOG_FEM3D_HIDE_walers = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_HIDE_walers", .Text = "FEM3D HIDE walers"}
         Me.TOG_FEM3D_HIDE_struts = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_HIDE_struts", .Text = "FEM3D HIDE struts"}
         Me.RibbonGroup33 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup33", .Text = "Mesh and calculate"}
@@ -1776,14 +1776,14 @@ Partial Class DeepMainElegant
         Me.BTN_LAGGING_ARCHING = New Elegant.Ui.Button() With {.Name = "BTN_LAGGING_ARCHING", .Text = "LAGGING ARCHING"}
         Me.DRP_FEM3D_Undrained = New Elegant.Ui.DropDown() With {.Name = "DRP_FEM3D_Undrained", .Text = "FEM3D Undrained"}
         Me.PopupMenu120 = New Elegant.Ui.PopupMenu()
-        Me.TOG_FEM3U_DesignSection = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3U_DesignSection", .Text = "FEM3U DesignSection"}
-        Me.TOG_FEM3U_Drained = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3U_Drained", .Text = "FEM3U Drained"}
-        Me.TOG_FEM3U_UNDRAINED = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3U_UNDRAINED", .Text = "FEM3U UNDRAINED"}
-        Me.TOG_FEM3U_DEFAULT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3U_DEFAULT", .Text = "FEM3U DEFAULT"}
+        Me.TOG_FEM3U_DesignSection = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3U_DesignSection", .Text = "FEM3U DesignSection", .Tag = -1}
+        Me.TOG_FEM3U_Drained = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3U_Drained", .Text = "FEM3U Drained", .Tag = 0}
+        Me.TOG_FEM3U_UNDRAINED = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3U_UNDRAINED", .Text = "FEM3U UNDRAINED", .Tag = 1}
+        Me.TOG_FEM3U_DEFAULT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3U_DEFAULT", .Text = "FEM3U DEFAULT", .Tag = 2}
         Me.SPLT_FEM3D_WAT = New Elegant.Ui.SplitButton() With {.Name = "SPLT_FEM3D_WAT", .Text = "FEM3D WAT"}
         Me.PopupMenu121 = New Elegant.Ui.PopupMenu()
-        Me.TOG_FEM3D_HYD = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_HYD", .Text = "FEM3D HYD"}
-        Me.TOG_FEM3D_FLOW = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_FLOW", .Text = "FEM3D FLOW"}
+        Me.TOG_FEM3D_HYD = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_HYD", .Text = "FEM3D HYD", .Tag = 0}
+        Me.TOG_FEM3D_FLOW = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_FLOW", .Text = "FEM3D FLOW", .Tag = 1}
         Me.TOG_FEM3D_HideWaterSurfaces = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_HideWaterSurfaces", .Text = "FEM3D HideWaterSurfaces"}
         Me.TOG_FEM3D_HIDE_ANCHORS3D = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_HIDE_ANCHORS3D", .Text = "FEM3D HIDE ANCHORS3D"}
         Me.TOG_FEM3D_HIDE_SLABS3D = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_HIDE_SLABS3D", .Text = "FEM3D HIDE SLABS3D"}
@@ -1843,13 +1843,13 @@ Partial Class DeepMainElegant
         Me.TOG_PILE_ABUT_MODE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_PILE_ABUT_MODE", .Text = "PILE ABUT MODE"}
         Me.DRP_RES_WATER3D = New Elegant.Ui.DropDown() With {.Name = "DRP_RES_WATER3D", .Text = "RES WATER3D"}
         Me.PopupMenu125 = New Elegant.Ui.PopupMenu()
-        Me.TOG_RESFEM3_U_PressuresSteady = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_U_PressuresSteady", .Text = "RESFEM3 U PressuresSteady"}
-        Me.TOG_RESFEM3_U_NoRES = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_U_NoRES", .Text = "RESFEM3 U NoRES"}
-        Me.TOG_RESFEM3_U_Excess = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_U_Excess", .Text = "RESFEM3 U Excess"}
-        Me.TOG_RESFEM3_U_Waterflow = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_U_Waterflow", .Text = "RESFEM3 U Waterflow"}
-        Me.TOG_RESFEM3_U_FlowX = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_U_FlowX", .Text = "RESFEM3 U FlowX"}
+        Me.TOG_RESFEM3_U_PressuresSteady = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_U_PressuresSteady", .Text = "RESFEM3 U PressuresSteady", .Tag = 9}
+        Me.TOG_RESFEM3_U_NoRES = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_U_NoRES", .Text = "RESFEM3 U NoRES", .Tag = -1}
+        Me.TOG_RESFEM3_U_Excess = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_U_Excess", .Text = "RESFEM3 U Excess", .Tag = 10}
+        Me.TOG_RESFEM3_U_Waterflow = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_U_Waterflow", .Text = "RESFEM3 U Waterflow", .Tag = 11}
+        Me.TOG_RESFEM3_U_FlowX = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_U_FlowX", .Text = "RESFEM3 U FlowX", .Tag = 12}
         Me.TOG_RESFEM3_FlowY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_FlowY", .Text = "RESFEM3 FlowY"}
-        Me.TOG_RESFEM3_U_TotalHead = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_U_TotalHead", .Text = "RESFEM3 U TotalHead"}
+        Me.TOG_RESFEM3_U_TotalHead = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_U_TotalHead", .Text = "RESFEM3 U TotalHead", .Tag = 14}
         Me.SPLT_GIF_GENERATOR = New Elegant.Ui.SplitButton() With {.Name = "SPLT_GIF_GENERATOR", .Text = "GIF GENERATOR"}
         Me.PopupMenu126 = New Elegant.Ui.PopupMenu()
         Me.BTN_GIF_EXPORT = New Elegant.Ui.Button() With {.Name = "BTN_GIF_EXPORT", .Text = "GIF EXPORT"}
@@ -1905,14 +1905,14 @@ Partial Class DeepMainElegant
         Me.PopupMenu136 = New Elegant.Ui.PopupMenu()
         Me.DRP_CAP_PLAN_REACT = New Elegant.Ui.DropDown() With {.Name = "DRP_CAP_PLAN_REACT", .Text = "CAP PLAN REACT"}
         Me.PopupMenu137 = New Elegant.Ui.PopupMenu()
-        Me.TOG_CAP_PILE_R_NotVisib = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CAP_PILE_R_NotVisib", .Text = "CAP PILE R NotVisib"}
-        Me.TOG_CAP_PILE_R_Total = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CAP_PILE_R_Total", .Text = "CAP PILE R Total"}
-        Me.TOG_CAP_PILE_R_XY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CAP_PILE_R_XY", .Text = "CAP PILE R XY"}
-        Me.TOG_CAP_PILE_R_X = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CAP_PILE_R_X", .Text = "CAP PILE R X"}
-        Me.TOG_CAP_PILE_R_Y = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CAP_PILE_R_Y", .Text = "CAP PILE R Y"}
-        Me.TOG_CAP_PILE_R_LocalXY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CAP_PILE_R_LocalXY", .Text = "CAP PILE R LocalXY"}
+        Me.TOG_CAP_PILE_R_NotVisib = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CAP_PILE_R_NotVisib", .Text = "CAP PILE R NotVisib", .Tag = 0}
+        Me.TOG_CAP_PILE_R_Total = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CAP_PILE_R_Total", .Text = "CAP PILE R Total", .Tag = 1}
+        Me.TOG_CAP_PILE_R_XY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CAP_PILE_R_XY", .Text = "CAP PILE R XY", .Tag = 2}
+        Me.TOG_CAP_PILE_R_X = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CAP_PILE_R_X", .Text = "CAP PILE R X", .Tag = 3}
+        Me.TOG_CAP_PILE_R_Y = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CAP_PILE_R_Y", .Text = "CAP PILE R Y", .Tag = 4}
+        Me.TOG_CAP_PILE_R_LocalXY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CAP_PILE_R_LocalXY", .Text = "CAP PILE R LocalXY", .Tag = 5}
         Me.TOG_ShowPileXDirection = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ShowPileXDirection", .Text = "ShowPileXDirection"}
-        Me.TOG_CAP_PILE_R_Z = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CAP_PILE_R_Z", .Text = "CAP PILE R Z"}
+        Me.TOG_CAP_PILE_R_Z = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CAP_PILE_R_Z", .Text = "CAP PILE R Z", .Tag = 6}
         Me.BTN_EditStrutPressLevels3D = New Elegant.Ui.Button() With {.Name = "BTN_EditStrutPressLevels3D", .Text = "EditStrutPressLevels3D"}
         Me.BTN_WIZ_BREAKWATER = New Elegant.Ui.Button() With {.Name = "BTN_WIZ_BREAKWATER", .Text = "WIZ BREAKWATER"}
         Me.BTN_ImportBoringsAI = New Elegant.Ui.Button() With {.Name = "BTN_ImportBoringsAI", .Text = "ImportBoringsAI"}
@@ -1958,7 +1958,7 @@ Partial Class DeepMainElegant
         Me.TOG_SLP_ANAL_BISHOP = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLP_ANAL_BISHOP", .Text = "SLP ANAL BISHOP"}
         Me.Separator67 = New Elegant.Ui.Separator() With {.Name = "Separator67"}
         Me.Separator68 = New Elegant.Ui.Separator() With {.Name = "Separator68"}
-        Me.BTN_STRC_EUR_ALLOW = New Elegant.Ui.Button() With {.Name = "BTN_STRC_EUR_ALLOW", .Text = "STRC EUR ALLOW"}
+        Me.BTN_STRC_EUR_ALLOW = New Elegant.Ui.Button() With {.Name = "BTN_STRC_EUR_ALLOW", .Text = "STRC EUR ALLOW", .Tag = 5}
         Me.BTN_SCODES_GEN_EUR_DA1 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_EUR_DA1", .Text = "SCODES GEN EUR DA1"}
         Me.Separator69 = New Elegant.Ui.Separator() With {.Name = "Separator69"}
         Me.Separator70 = New Elegant.Ui.Separator() With {.Name = "Separator70"}
@@ -2041,9 +2041,9 @@ Partial Class DeepMainElegant
         Me.Separator24 = New Elegant.Ui.Separator() With {.Name = "Separator24"}
         Me.BTN_GenerateAllDS = New Elegant.Ui.Button() With {.Name = "BTN_GenerateAllDS", .Text = "GenerateAllDS"}
         Me.PopupMenu32 = New Elegant.Ui.PopupMenu()
-        Me.BTN_STRC_US_ALLOW = New Elegant.Ui.Button() With {.Name = "BTN_STRC_US_ALLOW", .Text = "STRC US ALLOW"}
-        Me.BTN_STRC_US_LRFD = New Elegant.Ui.Button() With {.Name = "BTN_STRC_US_LRFD", .Text = "STRC US LRFD"}
-        Me.BTN_STRC_EUR = New Elegant.Ui.Button() With {.Name = "BTN_STRC_EUR", .Text = "STRC EUR"}
+        Me.BTN_STRC_US_ALLOW = New Elegant.Ui.Button() With {.Name = "BTN_STRC_US_ALLOW", .Text = "STRC US ALLOW", .Tag = 1}
+        Me.BTN_STRC_US_LRFD = New Elegant.Ui.Button() With {.Name = "BTN_STRC_US_LRFD", .Text = "STRC US LRFD", .Tag = 2}
+        Me.BTN_STRC_EUR = New Elegant.Ui.Button() With {.Name = "BTN_STRC_EUR", .Text = "STRC EUR", .Tag = 0}
         Me.Separator25 = New Elegant.Ui.Separator() With {.Name = "Separator25"}
         Me.Separator26 = New Elegant.Ui.Separator() With {.Name = "Separator26"}
         Me.BTN_CodeAdvanced = New Elegant.Ui.Button() With {.Name = "BTN_CodeAdvanced", .Text = "CodeAdvanced"}
@@ -2057,17 +2057,17 @@ Partial Class DeepMainElegant
         Me.TOG_ConsiderServiceConc = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ConsiderServiceConc", .Text = "ConsiderServiceConc"}
         Me.RBTN_Results_Axial = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Axial", .Text = "Axial"}
         Me.RBTN_Results_iHYD = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_iHYD", .Text = "iHYD"}
-        Me.BTN_STRC_ITA = New Elegant.Ui.Button() With {.Name = "BTN_STRC_ITA", .Text = "STRC ITA"}
+        Me.BTN_STRC_ITA = New Elegant.Ui.Button() With {.Name = "BTN_STRC_ITA", .Text = "STRC ITA", .Tag = 3}
         Me.Separator28 = New Elegant.Ui.Separator() With {.Name = "Separator28"}
         Me.TOG_CodesShowIndividual = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CodesShowIndividual", .Text = "CodesShowIndividual"}
-        Me.TOG_RESFEM_SOIL_DTOTAL = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_DTOTAL", .Text = "RESFEM SOIL DTOTAL"}
+        Me.TOG_RESFEM_SOIL_DTOTAL = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_DTOTAL", .Text = "RESFEM SOIL DTOTAL", .Tag = 15}
         Me.Separator185 = New Elegant.Ui.Separator() With {.Name = "Separator185"}
-        Me.TOG_RESFEM3D_SOIL_FAILRAT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3D_SOIL_FAILRAT", .Text = "RESFEM3D SOIL FAILRAT"}
-        Me.TOG_RESFEM3D_SOIL_LOADANGLE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3D_SOIL_LOADANGLE", .Text = "RESFEM3D SOIL LOADANGLE"}
-        Me.TOG_RESFEM3_SHELL_COMB_S = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_COMB_S", .Text = "RESFEM3 SHELL COMB S"}
-        Me.TOG_RESFEM3_SHELL_uxy = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_uxy", .Text = "RESFEM3 SHELL uxy"}
-        Me.TOG_FEMprin_FAILRAT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMprin_FAILRAT", .Text = "FEMprin FAILRAT"}
-        Me.TOG_FEMprin_LoadAngle = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMprin_LoadAngle", .Text = "FEMprin LoadAngle"}
+        Me.TOG_RESFEM3D_SOIL_FAILRAT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3D_SOIL_FAILRAT", .Text = "RESFEM3D SOIL FAILRAT", .Tag = 16}
+        Me.TOG_RESFEM3D_SOIL_LOADANGLE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3D_SOIL_LOADANGLE", .Text = "RESFEM3D SOIL LOADANGLE", .Tag = 17}
+        Me.TOG_RESFEM3_SHELL_COMB_S = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_COMB_S", .Text = "RESFEM3 SHELL COMB S", .Tag = 14}
+        Me.TOG_RESFEM3_SHELL_uxy = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_uxy", .Text = "RESFEM3 SHELL uxy", .Tag = 15}
+        Me.TOG_FEMprin_FAILRAT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMprin_FAILRAT", .Text = "FEMprin FAILRAT", .Tag = FEM_Plotter.Res_failureRatio}
+        Me.TOG_FEMprin_LoadAngle = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMprin_LoadAngle", .Text = "FEMprin LoadAngle", .Tag = FEM_Plotter.RES_lodeAngle}
         Me.Separator187 = New Elegant.Ui.Separator() With {.Name = "Separator187"}
         Me.SPLT_EC7_2023 = New Elegant.Ui.SplitButton() With {.Name = "SPLT_EC7_2023", .Text = "EC7 2023"}
         Me.PopupMenu129 = New Elegant.Ui.PopupMenu()
