@@ -2,9 +2,10 @@
 Namespace DEEPEX2014
 Partial Module MOD_DeepCommandCenter
     Partial Class DeepCommandCenters
+        ' Update_Calc_CommandNewDS codes: 36 sets IncludeWallFrictionForClays, 37 SlopeCharacterize.
         Public Enum CalcCenterCodeEnum
-            WallReinforcementsInteraction
-            SoilInteraction
+            WallReinforcementsInteraction = 36
+            SoilInteraction = 37
         End Enum
     End Class
 End Module
