@@ -80,6 +80,16 @@ Module MainWindowRun
                               String.Join(",", Groups.Select(Function(g) g.Text & ":" & g.Width)),
                               Groups.Select(Function(g) g.Right).DefaultIfEmpty(0).Max(), Area.Width)
         Next
+        ' two option buttons whose shared click handlers take the option from the clicked button's Tag:
+        ' the gravity wall's third support-moment toggle (K0 and Ka) and the US LRFD structural code
+        ' (both are items of drop-down menus, not children of the window: taken from the window's fields)
+        Dim Item = Function(Name As String) CType(GetType(DeepMainElegant).GetProperty(Name, Reflection.BindingFlags.NonPublic Or
+                                              Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).GetValue(W), Control)
+        Dim Toggle = Item("TOG_GRV_SUP_2")
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Toggle, {EventArgs.Empty})
+        CType(Item("BTN_STRC_US_LRFD"), Button).PerformClick()
+        Console.WriteLine("TAGS supportmoments={0} steelcode={1}", CInt(MOD_3D_Project.Project3D.DesignSections(0).Staging(0).S(0).GravityWallSupportMoments),
+                          MOD_3D_Project.Project3D.DesignSections(0).SteelCodeIndex)
         AddHandler W.FormClosed, Sub() Console.WriteLine("MAINWINDOW closed")
         ' Closing asks whether to save the project, in a message box that runs inside this tick: the
         ' answer is posted to the window's thread.

@@ -41,6 +41,9 @@ Public Class MainWindowTests
                 Assert.True(F(3) = "cut=0", T)
                 Assert.DoesNotContain("RibbonTabPage", F(0))
             Next
+            ' a toggle and a button of shared handlers store the option their Tag names (K0 and Ka = 2;
+            ' the US LRFD code mode's steel code ASCE7_22_3A = 36)
+            Assert.Contains("TAGS supportmoments=2 steelcode=36", Output.Result)
             Assert.Contains("MAINWINDOW closed", Output.Result)
             Assert.Equal(0, P.ExitCode)
         End Using
