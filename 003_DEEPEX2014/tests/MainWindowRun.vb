@@ -91,16 +91,26 @@ Module MainWindowRun
         Catch ex As Exception
             Console.WriteLine("DEFAULTPROJECT failed " & ex.ToString().Replace(vbLf, " "))
         End Try
-        AddHandler W.FormClosed, Sub() Console.WriteLine("MAINWINDOW closed")
-        ' Closing asks whether to save the project, in a message box that runs inside this tick: the
-        ' answer is posted to the window's thread.
+        ' The questions below (apply to all stages?) and on closing (save the project?) come in message
+        ' boxes that run inside this tick: No is posted to the window's thread.
         Answer = New Threading.Timer(Sub() W.BeginInvoke(New Action(AddressOf AnswerSaveQuestion)), Nothing, 1000, 1000)
+        ' two option buttons whose shared click handlers take the option from the clicked button's Tag:
+        ' the gravity wall's third support-moment toggle (K0 and Ka) and the US LRFD structural code
+        ' (both are items of drop-down menus, not children of the window: taken from the window's fields)
+        Dim Item = Function(Name As String) CType(GetType(DeepMainElegant).GetProperty(Name, Reflection.BindingFlags.NonPublic Or
+                                              Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).GetValue(W), Control)
+        Dim Toggle = Item("TOG_GRV_SUP_2")
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Toggle, {EventArgs.Empty})
+        CType(Item("BTN_STRC_US_LRFD"), Button).PerformClick()
+        Console.WriteLine("TAGS supportmoments={0} steelcode={1}", CInt(DS.Staging(0).S(DS.StageCur).GravityWallSupportMoments),
+                          MOD_3D_Project.Project3D.DesignSections(0).SteelCodeIndex)
+        AddHandler W.FormClosed, Sub() Console.WriteLine("MAINWINDOW closed")
         ' The window shows itself modally: a dialog result ends it. (Mono's Close validates every
         ' control of the window, where Windows validates only the active one.)
         W.DialogResult = DialogResult.Cancel
     End Sub
 
-    ''' <summary>No, as a user leaving a new project without saving it.</summary>
+    ''' <summary>No, as a user leaving a new project without saving it (or keeping an option to the stage shown).</summary>
     Private Sub AnswerSaveQuestion()
         For Each F In Application.OpenForms.Cast(Of Form)().Where(Function(M) M.Visible AndAlso M.GetType().Name = "MessageBoxForm").ToList()
             Descendants(F).OfType(Of Button)().First(Function(B) B.Text.Replace("&", "") = "No").PerformClick()

@@ -47,6 +47,9 @@ Public Class MainWindowTests
             Assert.True(D.ContainsKey("rtwall") AndAlso D("rtwall") = "True", Def)
             Assert.Equal(D("stages"), D("calculated"))
             Assert.True(CDbl(D("toefsrot")) > 0, Def)
+            ' a toggle and a button of shared handlers store the option their Tag names (K0 and Ka = 2;
+            ' the US LRFD code mode's steel code ASCE7_22_3A = 36)
+            Assert.Contains("TAGS supportmoments=2 steelcode=36", Output.Result)
             Assert.Contains("MAINWINDOW closed", Output.Result)
             Assert.Equal(0, P.ExitCode)
         End Using

@@ -35,8 +35,8 @@ Friend Class FETieRod
         Me.yo = Math.Round(yo, tolgeo)
         Me.x1 = Math.Round(x1, tolgeo)
         Me.y1 = Math.Round(y1, tolgeo)
-        WallIndex1 = wallindex1
-        WallIndex2 = wallindex2
+        Me.WallIndex1 = wallindex1
+        Me.WallIndex2 = wallindex2
         Me.isprestressed = Isprestressed
         ' Prestress is stored per unit width, one entry per stage, e.g. 100 with Swidth 2.5 gives
         ' 40. The isprestressed array is kept as passed and must cover every stage index used

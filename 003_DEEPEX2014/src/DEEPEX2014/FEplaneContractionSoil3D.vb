@@ -22,7 +22,7 @@ Public Class FEplaneContractionSoil3D
         Me.tag = tag
         Me.isActive = isActive
         Me.imposeDisp = imposeDisp
-        includeperimeter = IncludePerimeter
+        Me.includeperimeter = IncludePerimeter
 
         ReDim xp(perimeter.Count - 1)
         ReDim yp(perimeter.Count - 1)

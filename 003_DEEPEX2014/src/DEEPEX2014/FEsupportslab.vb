@@ -60,15 +60,15 @@ Friend Class FEsupportslab
             Me.yo = yo
             Me.xf = xf
             Me.yf = yf
-            connectiontag1 = connectionTag1
-            connectiontag2 = connectionTag2
+            Me.connectiontag1 = connectionTag1
+            Me.connectiontag2 = connectionTag2
         Else
             Me.xo = xf
             Me.yo = yf
             Me.xf = xo
             Me.yf = yo
-            connectiontag1 = connectionTag2
-            connectiontag2 = connectionTag1
+            Me.connectiontag1 = connectionTag2
+            Me.connectiontag2 = connectionTag1
         End If
 
         Me.wloads = wloads

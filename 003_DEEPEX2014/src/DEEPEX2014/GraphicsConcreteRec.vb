@@ -35,7 +35,7 @@ Public Class GraphicsConcreteRec
         Me.NlongLeft = NlongLeft
         Me.NlongRight = NlongRight
         Me.Nstirrups = Nstirrups
-        hasSTeelBeams = hasSteelBeams
+        Me.hasSTeelBeams = hasSteelBeams
         hasUserRebars = hasUserReinforcement
         ' The lists are kept only when their flag is set, and draw reads them only under the same
         ' flags.
