@@ -99,8 +99,9 @@ Public Class FRM_MapLocateNew
                 mymap.DeleteTemporaryMapFile()
 
                 ' This saves the unrotated source image. If no image was ever loaded, this throws
-                ' and the message box shows the error.
-                BTN_Regen.Image.Save(MapReference.MapDirectory & MapReference.MapImageFileName)
+                ' and the message box shows the error. The full path is the one the reader below
+                ' opens (GDI+ takes the path as given, without the file system's separator mapping).
+                BTN_Regen.Image.Save(IO.Path.GetFullPath(MapReference.MapDirectory & MapReference.MapImageFileName))
 
                 Dim fstr As IO.StreamReader = New IO.StreamReader(MapReference.MapDirectory & MapReference.MapImageFileName)
 
