@@ -1610,10 +1610,10 @@ Public Module MOD_BuildingDamage
             If MyN = 9 Then MyN = MyN
             Dim nPtActual As Integer = ST.SETTL_xy.GetUpperBound(0)
             Dim nPt As Integer
-            Dim ST_x(0 To nPtActual) As Double ''X values of the surface settlement points
+            Dim ST_x(0 To nPtActual) As Double ''distances of the surface settlement points from the excavation, as the building's XfromWall
             Dim j As Integer
             For j = 0 To nPtActual
-                ST_x(j) = ST.SETTL_xy(j).X
+                ST_x(j) = Math.Abs(ST.SETTL_xy(j).X - Xwall)
             Next
             nPt = ST_x.GetUpperBound(0) ''get updated point number
             ' When the wall is deeper than the profile is wide and the first settlement is not 0

@@ -1,0 +1,64 @@
+Imports DEEPEX2014
+
+''' <summary>
+''' Building damage of a building beside a cut, as the damage calculation takes it from a calculated
+''' design section: the settlement trough behind the wall reaches the building's wall points by their
+''' distance from the excavation, and the deflection ratio and category come from those settlements.
+''' </summary>
+Public Class BuildingDamageTests
+
+    <Fact>
+    Public Sub ABuildingBesideTheCutTakesTheTroughsSettlementsAndTheirDeflectionRatio()
+        ' The new project of the program's start (US units), a second stage cut 6 ft on the right of
+        ' the wall at x = 0, calculated by limit equilibrium with the settlement estimate.
+        Dim start As New FormHandlersTests()
+        Dim P3 = MOD_3D_Project.Project3D
+        Dim DS = P3.DesignSections(0)
+        DeepCommandCenter.Apply_AnalysisMode(DS, 900)
+        DeepCommandCenter.AddStageDS(DS, P3)
+        DeepCommandCenter.ExcavateRight(DS, 6.0, 1, P3)
+        DS.Staging(0).S(1).BaseWallIsActive = True
+        Dim closer = FormHandlersTests.CloseMessageBoxes()
+        MOD_DeepCalculator.DeepCalculator.CalculateALLnew(P3, Nothing, DS, Nothing, Nothing, 0, Nothing, 0, Nothing, False, False, False)
+        closer.Dispose()
+        Dim trough = DS.Staging(0).S(1).SETTL_dv
+        Assert.All(trough, Sub(v) Assert.False(Double.IsNaN(v)))
+
+        ' A two-storey building on the retained side, 2 to 12 ft from the wall, its exterior walls
+        ' continuous, assessed from the design section.
+        Dim B As New MOD_Buildings.Building
+        With B
+            .X0 = -2 : .Y0 = 0 : .Xwidth = 10 : .Ywidth = 6 : .nXcol = 3 : .nYcol = 2
+            .nFloors = 2 : .nBasement = 0 : .H = 6 : .GradeEL = 0
+            .FootBx = 1 : .FootBy = 1 : .FootT = 1
+            .FloorT = 0.2 : .FloorTBase = 0.3 : .DL = 2 : .LL = 3
+            .ColSec.A = 0.16 : .ColSec.bx = 0.4 : .ColSec.by = 0.4 : .ColDENS = 24
+            .BeamSec.A = 0.15 : .BeamSec.bx = 0.3 : .BeamSec.by = 0.5 : .BeamDENS = 24
+            .HasBeams = True : .HasExteriorWalls = True : .ExteriorWallBottom_Continuous = True
+        End With
+        B.Create_RectBuilding(True, False, True, False, 0, DS.ProjectInfo)
+        B.DamageAnalysisMode = 1 : B.DSindex = 0
+        P3.Buildings.Clear()
+        P3.Buildings.Add(B)
+        Dim C As New MOD_BuildingDamageCalculator.BuildingDamageCalculator
+        C.CalculateAllBuildings(P3.Buildings, P3.DesignSections, Nothing, P3.WallPerimeters, P3, Nothing)
+
+        ' The continuous wall along the section, at stage 1: its points run from 12 ft to 2 ft from
+        ' the wall and settle more the nearer they are.
+        Dim Q = B.WallDamageResults(0).RES(1)
+        Dim n = Q.MyDZ.GetUpperBound(0)
+        Assert.Equal(12.0, Q.XfromWall(0), 9)
+        Assert.Equal(2.0, Q.XfromWall(n), 9)
+        Assert.All(Q.MyDZ, Sub(v) Assert.False(Double.IsNaN(v)))
+        Assert.True(Q.MyDZ(n) > Q.MyDZ(0) AndAlso Q.MyDZ(0) > 0)
+
+        ' The deflection ratio by hand: the largest settlement below the chord between the wall's
+        ' ends, over the chord's length.
+        Dim L = Q.MyX(n), slope = (Q.MyDZ(n) - Q.MyDZ(0)) / L, dev = 0.0
+        For j = 0 To n
+            dev = Math.Max(dev, (Q.MyDZ(j) - (Q.MyDZ(0) + slope * Q.MyX(j))) * Math.Cos(Math.Atan(slope)))
+        Next
+        Assert.Equal(dev / (L / Math.Cos(Math.Atan(slope))), Q.SettleDamage.Beta, 9)
+        Assert.InRange(Q.SettleDamage.DamageIndexMax, 0, 5)
+    End Sub
+End Class
