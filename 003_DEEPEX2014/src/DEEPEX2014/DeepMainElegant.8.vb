@@ -188,7 +188,7 @@ Partial Public Class DeepMainElegant
 
     Private Sub CopyApropriate3DgraphicsToTemp()
 
-        Dim names As String() = {"arial14.png", "arial14.txt", "arial20.png", "arial20.txt", "colorbar.png", "colorbar2.png", "font.png", "font2_0.png"}
+        Dim names As String() = {"arial14.png", "arial14.txt", "arial20.png", "arial20.txt", "colorbar.png", "colorbar2.png", "font.png", "font2_0.png", "IconOff80.png", "IconOn80.png"}
         Dim i As Integer
         For i = 0 To names.GetUpperBound(0)
             ' Each graphics file has its own Try, so one missing source file does not stop the
