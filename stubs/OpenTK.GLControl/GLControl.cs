@@ -39,6 +39,8 @@ namespace OpenTK
 
         void EnsureContext()
         {
+            // As OpenTK's own control does, a call that needs the context makes the window first.
+            if (!IsHandleCreated && !IsDisposed) CreateHandle();
             if (tried || !IsHandleCreated) return;
             tried = true;
             try
@@ -60,7 +62,7 @@ namespace OpenTK
             }
         }
 
-        protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); tried = false; }
+        protected override void OnHandleCreated(EventArgs e) { tried = false; EnsureContext(); base.OnHandleCreated(e); }
         protected override void OnHandleDestroyed(EventArgs e)
         {
             if (context != null) { context.Dispose(); context = null; }
