@@ -161,6 +161,9 @@ Partial Public Class DeepMainElegant
 
     Private Sub BTN_FEM3D_StageOpts_Click(sender As Object, e As EventArgs) Handles BTN_FEM3D_StageOpts.Click, SPLT_FEM3D_STAGE_OPTS.ButtonClick
         Dim Stageparams3dfem As FRM_stageProperties3DfEM
+        For i As Integer = Project3D.FEM3d_stageproperties.Count To Project3D.MaxNumberOfStages
+            Project3D.FEM3d_stageproperties.Add(New FEM3D_Stage_properties)
+        Next
         ' A negative stage number falls back to stage 0.
         If Project3D.StageNumber > -1 Then
             Stageparams3dfem = New FRM_stageProperties3DfEM(Project3D.FEM3d_stageproperties, Project3D.StageNumber, False)
@@ -296,6 +299,10 @@ Partial Public Class DeepMainElegant
                 Project3D.systematic3d.GenerateMesh()
                 Project3D.systematic3d.ConstructModel()
             End If
+            ' One settings entry per stage, as the 3D view adds them, where the view has not been opened.
+            For i As Integer = Project3D.FEM3d_stageproperties.Count To Project3D.MaxNumberOfStages
+                Project3D.FEM3d_stageproperties.Add(New FEM3D_Stage_properties)
+            Next
             Project3D.systematic3d.RecordModel()
             Project3D.systematic3d.RunAnalysis(False, False, False)
 

@@ -641,7 +641,8 @@ Public Class FEslab3D
                     Case 14 : val = Math.Sqrt(fe.S11g(c) ^ 2 + fe.S22g(c) ^ 2)
                     Case Else : val = Math.Sqrt(n.ux ^ 2 + n.uy ^ 2)
                 End Select
-                Cols.Add(shellResultsCoordinator.getColor(val, slabFEMresults))
+                ' With no shell result chosen (-1) the slab keeps its own colour.
+                Cols.Add(If(slabFEMresults = -1, Mycolor, shellResultsCoordinator.getColor(val, slabFEMresults)))
             Next
         Next
         graphicObjects3D_post = TriangleMesh(P, Cols)
