@@ -142,6 +142,39 @@ Public Class FEModel3DTests
     End Function
 
     <Fact>
+    Public Sub GeostaticStageStressIsUnitWeightTimesDepthAtEachPointOfATetrahedron()
+        ' Ground at z = 0 (two interior triangles of the stage-0 surface over the 20 x 20 x 10 box),
+        ' one soil layer of unit weight 20 from 0 to -10, Ko 0.5, dry. A tetrahedron 2 to 5 deep:
+        ' the line the greenfield stage writes holds per point Szz = -20 x depth of the point
+        ' and Sxx = Syy = 0.5 Szz, no shear; point 1 lies near corner 2 (FEquadTetrahedral3D's
+        ' order), e.g. at depth 2 + 3 x 0.1382 = 2.415: Szz = -48.29.
+        Dim P3 As New MOD_3D_Project.Project3D_Deep
+        P3.GeneralInfo.ConvG = 1
+        P3.Soils.Add(New MODsoils.Soil) : P3.Soils.Add(New MODsoils.Soil With {.gt = 20})
+        Dim surf As New FEsurface3D With {.xmin = -10, .xmax = 10, .ymin = -10, .ymax = 10, .zmin = -10}
+        Dim c = {New surfacePoint(1, -10, -10, 0), New surfacePoint(2, 10, -10, 0), New surfacePoint(3, 10, 10, 0), New surfacePoint(4, -10, 10, 0)}
+        surf.meshTriangles.Add(New surfaceTriangle(1, c(0), c(1), c(2)))
+        surf.meshTriangles.Add(New surfaceTriangle(2, c(0), c(2), c(3)))
+        Dim sys As New systematicFEMmodel3D(1.0, 0) With {.project = P3, .DryAnalysis = True}
+        sys.StageSurfaces.Add(surf)
+        sys.soilLayers.Add(New FEboxvolume3D(-10, -10, -10, 10, 10, 0) With {.matid = 0})
+        Dim T = Tet(New Gmsh3D, {{0, 0, -5}, {3, 0, -2}, {0, 3, -2}, {0, 0, -2}})
+        T.Ko = 0.5 : T.Active = {True} : T.eleId = 1
+        sys.soilElements.Add(T)
+        Dim t1 = Assert.Single(Lines(Sub(w) sys.imposeK0stressState(w))).Split(" "c)
+        Assert.Equal({"ImposedStressState3D", "1"}, {t1(0), t1(1)})
+        For j = 0 To 3
+            Dim x, y, z As Double
+            T.getXYZgp(j, x, y, z)
+            Assert.Equal(20 * z, CDbl(t1(2 + 6 * j + 2)), 6)
+            Assert.Equal(0.5 * 20 * z, CDbl(t1(2 + 6 * j)), 6)
+            Assert.Equal(0.5 * 20 * z, CDbl(t1(2 + 6 * j + 1)), 6)
+            Assert.Equal(0.0, CDbl(t1(2 + 6 * j + 3)))
+        Next
+        Assert.Equal(-20 * (2 + 3 * 0.1381966), CDbl(t1(4)), 4)
+    End Sub
+
+    <Fact>
     Public Sub BallastLayerTakesTheTetrahedraInsideItsPrismAndTheSubsoilNodesUnderIt()
         ' Track (0,0,0)-(10,0,0), ballast 4 wide at its base, 2 at its top, 1 high: the half width
         ' at height z is 2 - z. Tetrahedron A (y from -0.5 to 0.5, z 0.1 to 0.7) lies inside, B
