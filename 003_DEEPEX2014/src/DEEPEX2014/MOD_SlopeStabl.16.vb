@@ -22,7 +22,7 @@ Partial Module MOD_SlopeStabl
         'Returns or sets a boolean value that indicates if FSrot exists for this Sliding Surface
         'DataType => Boolean
         'Access => ReadWrite
-        Public SupportElemShearProfiles As List(Of SupportElementShearProfile)
+        Public SupportElemShearProfiles As New List(Of SupportElementShearProfile)
 
         Public Sub AnalyzeSlopeStabilityAutoSpecificFollowSurface(ByRef MyN As Integer, ByRef DS As MOD_DesignSectionClass.DesignSection, ByRef tempUserCode As MOD_SoilCodes.General_SoilCode, ByRef DR_Side As Integer, ByRef MyB As MOD_BoringClass.Boring, ByRef MySoils As List(Of MODsoils.Soil), ByRef SL As SlopeSearch, ByRef Windex As Integer, ByRef SLP(,) As SlopePoint, ByRef SF As SlidingSurface, ByRef TXT_Up As TextBox, ByRef UserSoilCase1 As Integer, ByRef UseCustomLineMode As Boolean, ByRef Xground() As Double, ByRef Zground() As Double, ByRef UseSlopeCodeB As Boolean, ByRef y3Dmin As Double, ByRef y3Dmax As Double, ByRef MyFRM As FormMainNew, ByRef MyScratch As MOD_ScratchWriter.ScratchWriter, ByRef OptRecordScratch As Boolean, ByRef P3 As MOD_3D_Project.Project3D_Deep, ByRef CustomSL1 As ModBorings.SurfaceLine, ByRef CustomSL2 As ModBorings.SurfaceLine, Optional ByVal IndxForView As Integer = -1)
             Dim AuxFlag As Boolean
