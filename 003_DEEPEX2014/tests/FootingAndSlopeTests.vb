@@ -159,4 +159,61 @@ Public Class FootingAndSlopeTests
             MOD_3D_Project.Project3D = keep
         End Try
     End Sub
+
+    ''' <summary>
+    ''' The SOE wizard's project in metric units, made on a new project of the program's start: a
+    ''' 12 m wall (2.5 to -9.5), sand g 18.84, phi 30, c 0, a 5 m cut in stage 1, water at 0
+    ''' behind the wall and -2.5 in front; the slope analysis turned on for stage 1 as the ribbon's
+    ''' check box does (each wall's stage), then the calculation Calc All runs.
+    ''' </summary>
+    Private Shared Function WizardCutCalculated() As MOD_DesignSectionClass.DesignSection
+        Dim start As New FormHandlersTests()
+        ModMain.EnableSlopeItems = True
+        FormHandlersTests.OpenDialog("FRM_UnitsChange",
+            Sub(f)
+                FormHandlersTests.M(f, "RB_Metric").Checked = True
+                FormHandlersTests.M(f, "BTN_Previous").PerformClick()
+            End Sub, MOD_3D_Project.Project3D.GeneralInfo.UnitSystem)
+        FormHandlersTests.OpenDialog("FRM_Wizard",
+            Sub(f)
+                ' the cantilever type, as the full edition's gallery picks it
+                f.GetType.GetMethod("ChangeProblemTypeParameters", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).Invoke(f, {FRM_Wizard.ProblemType_Cantilever})
+                FormHandlersTests.M(f, "TXT_D").Text = "5"
+                FormHandlersTests.M(f, "TXT_Hwall").Text = "12"
+                ' Next through its pages to the project it builds
+                For i = 0 To 8
+                    If Not f.Visible Then Exit For
+                    FormHandlersTests.M(f, "BTN_Next").PerformClick()
+                Next
+            End Sub, 0)
+        Dim P3 = MOD_3D_Project.Project3D
+        Dim DS = P3.DesignSections(0)
+        Assert.Equal(-2.5, DS.Staging(0).S(1).SurfaceR(0).Y)
+        For i = 0 To DS.GetNumberOfWalls
+            DS.Staging(i).S(1).AnalyzeSlopeStability = True
+        Next
+        MOD_DeepCalculator.DeepCalculator.CalculateALLnew(P3, Nothing, DS, New TextBox, New TextBox, 0, New ProgressBar, 0, New FormMainNew(0), True, False)
+        Return DS
+    End Function
+
+    <Fact>
+    Public Sub WizardCutGetsItsGlobalFactorFromCalcAll()
+        ' By hand (Bishop, circles under the wall tip that leave on the ground): dry 3.95 (centre
+        ' (0, 5), R 14.5), hydrostatic water on both sides 2.16; the program's flow round the wall
+        ' lies between them.
+        Dim ST = WizardCutCalculated().Staging(0).S(1)
+        Assert.True(ST.SlopeStabIsCalculated)
+        Assert.InRange(ST.SLPcrit.FSrot, 2.16, 3.95)
+    End Sub
+
+    <Fact>
+    Public Sub WizardCutGetsItsBasalFactorFromCalcAll()
+        ' The basic basal method, FS = (5.7 S + u + s'v) / (sv + q) at the subgrade (-2.5): in front
+        ' u = s'v = 0; sv behind = 18.84 x 5 = 94.2; S = tan 30 x the mean s'v of both wall faces
+        ' over 5 m below the subgrade, with hydrostatic water (69.2 + 8.84 d + 8.84 d) / 2 averaged
+        ' over d = 0..5 -> 56.7, S = 32.7: FS = 5.7 x 32.7 / 94.2 = 1.98.
+        Dim ST = WizardCutCalculated().Staging(0).S(1)
+        Assert.True(ST.FS_BasalIsCalculated)
+        Assert.InRange(ST.FS_BasalStability, 1.8, 2.2)
+    End Sub
 End Class
