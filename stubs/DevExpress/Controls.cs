@@ -161,7 +161,8 @@ namespace DevExpress.XtraReports.UI
         public BandCollection(XRControl owner = null) { this.owner = owner; }
         public Band this[int i] => (Band)List[i];
         public Band this[BandKind kind] => GetBandByType(KindType(kind));
-        public int Add(Band b) { b.Parent = owner; return List.Add(b); }
+        /// <summary>Adds a band; a band already in the report stays where it is (it is laid out once).</summary>
+        public int Add(Band b) { if (List.Contains(b)) return List.IndexOf(b); b.Parent = owner; return List.Add(b); }
         public void AddRange(Band[] bs) { foreach (var b in bs) Add(b); }
         public void Remove(Band b) { List.Remove(b); }
         public Band GetBandByType(Type t) { foreach (Band b in List) if (t.IsInstanceOfType(b)) return b; return null; }

@@ -16,6 +16,8 @@ namespace DevExpress.XtraReports.UI
         public string Text; public Font Font; public Color ForeColor, BackColor, BorderColor;
         public TextAlignment Alignment; public BorderSide Borders; public float BorderWidth;
         public PageInfo PageInfo; public string Format;
+        /// <summary>A cell of a table row (rows are written as table rows in RTF).</summary>
+        public bool Cell;
         /// <summary>The text to write on page <paramref name="number"/> of <paramref name="total"/>.</summary>
         public string TextOn(int number, int total)
         {
@@ -163,6 +165,7 @@ namespace DevExpress.XtraReports.UI
                 {
                     var item = TextOf(c, cx, y, c.WidthF * scale, h);
                     if (item.Borders == BorderSide.None) item.Borders = c.Borders == BorderSide.None ? (row.Borders | t.Borders) : c.Borders;
+                    item.Cell = true;
                     page.Items.Add(item);
                     cx += c.WidthF * scale;
                 }

@@ -193,7 +193,10 @@ namespace DevExpress.XtraReports.UI
         {
             lock (Gate) if (GlobalFontSettings.FontResolver == null) GlobalFontSettings.FontResolver = new FileFontResolver();
             var doc = new PdfDocument();
-            doc.Options.CompressContentStreams = report.ExportOptions.Pdf.Compressed;
+            // PDFsharp's deflate leaves every compressed stream without its end under Mono (its DeflateStream is
+            // read before it is closed), so the streams are written uncompressed, whatever Compressed asks.
+            doc.Options.NoCompression = true;
+            doc.Options.CompressContentStreams = false;
             for (int i = 0; i < report.Pages.Count; i++)
             {
                 var p = report.Pages[i];
@@ -206,7 +209,7 @@ namespace DevExpress.XtraReports.UI
         }
     }
 
-    /// <summary>Writes the pages' text and images into RTF, one paragraph per line of a page, cells split by tabs.</summary>
+    /// <summary>Writes the pages' text and images into RTF, one paragraph per line of a page, table cells as table rows.</summary>
     internal static class RtfOutput
     {
         public static void Write(XtraReport report, Stream stream)
@@ -220,6 +223,7 @@ namespace DevExpress.XtraReports.UI
                 if (i > 0 && (byPage || p.StartsWithBreak)) sb.Append(@"\page").Append('\n');
                 foreach (var line in p.Items.GroupBy(it => (int)Math.Round(it.Bounds.Y)).OrderBy(g => g.Key))
                 {
+                    if (line.All(it => it is TextItem t && t.Cell)) { Row(sb, line.OrderBy(it => it.Bounds.X).Cast<TextItem>().ToList(), i + 1, report.Pages.Count); continue; }
                     sb.Append(@"\pard ");
                     bool first = true;
                     foreach (var it in line.OrderBy(it => it.Bounds.X))
@@ -241,6 +245,26 @@ namespace DevExpress.XtraReports.UI
             sb.Append('}');
             var bytes = Encoding.ASCII.GetBytes(sb.ToString());
             stream.Write(bytes, 0, bytes.Length);
+        }
+
+        /// <summary>A table row: its cells' right edges in twips (from the page's left margin), then their texts.</summary>
+        private static void Row(StringBuilder sb, List<TextItem> cells, int number, int total)
+        {
+            float left = cells[0].Bounds.X;
+            sb.Append(@"\trowd\trgaph40");
+            foreach (var c in cells)
+            {
+                if (c.Borders != BorderSide.None) sb.Append(@"\clbrdrt\brdrs\clbrdrl\brdrs\clbrdrb\brdrs\clbrdrr\brdrs");
+                sb.Append(@"\cellx").Append((int)Math.Round((c.Bounds.Right - left) * 14.4));
+            }
+            sb.Append('\n');
+            foreach (var c in cells)
+            {
+                int half = (int)Math.Round(c.Font.SizeInPoints * 2);
+                sb.Append(@"\pard\intbl{\fs").Append(half).Append(c.Font.Bold ? @"\b" : "").Append(' ')
+                  .Append(Escape(c.TextOn(number, total))).Append(@"}\cell ");
+            }
+            sb.Append(@"\row").Append('\n');
         }
 
         private static void Picture(StringBuilder sb, ImageItem im)

@@ -1,12 +1,14 @@
 // Stand-in for Microsoft.Office.Interop.Word: the Word application that the report export drives,
 // early-bound or late-bound through its ProgId "Word.Application". A document is a list of RTF
 // pieces (InsertFile), page breaks and typed text, with an optional page header made of text and
-// PAGE / NUMPAGES fields; SaveAs writes it as one RTF file (which Word opens as a document).
+// PAGE / NUMPAGES fields; its tables are the runs of table rows in those pieces, formatted as set;
+// SaveAs writes it as one RTF file (which Word opens as a document).
 using System;
 using System.Collections.Generic;
 using System.IO;
 using System.Runtime.InteropServices;
 using System.Text;
+using System.Text.RegularExpressions;
 
 namespace Microsoft.Office.Interop.Word
 {
@@ -46,12 +48,13 @@ namespace Microsoft.Office.Interop.Word
         internal WdParagraphAlignment HeaderAlignment;
         public Range Range() => new Range(this);
         public Paragraphs Paragraphs => new Paragraphs(this);
-        /// <summary>Tables of the inserted pieces are kept as they came; none are listed for formatting.</summary>
-        public Tables Tables { get; } = new Tables();
+        /// <summary>The tables of the document's body (runs of RTF table rows), with the formatting set on them.</summary>
+        public Tables Tables => new Tables(this);
+        internal readonly List<Table> TableList = new List<Table>();
 
         public void SaveAs(object FileName)
         {
-            File.WriteAllText(Convert.ToString(FileName), Rtf.Merge(Body, Header, HeaderAlignment), Encoding.ASCII);
+            File.WriteAllText(Convert.ToString(FileName), Tables.Format(Rtf.Merge(Body, Header, HeaderAlignment), TableList), Encoding.ASCII);
         }
     }
 
@@ -84,20 +87,77 @@ namespace Microsoft.Office.Interop.Word
 
     public class Tables
     {
-        public int Count => 0;
-        public Table Item(int Index) { throw new ArgumentOutOfRangeException(nameof(Index)); }
+        static readonly Regex RowRx = new Regex(@"\\trowd.*?\\row(?![a-z])", RegexOptions.Singleline);
+        readonly Document doc;
+        internal Tables(Document doc) { this.doc = doc; }
+
+        /// <summary>The rows of each table of an RTF text: rows with nothing but white space between them form one table.</summary>
+        static List<List<Match>> Find(string rtf)
+        {
+            var tables = new List<List<Match>>();
+            int last = -1;
+            foreach (Match m in RowRx.Matches(rtf))
+            {
+                if (last < 0 || rtf.Substring(last, m.Index - last).Trim().Length > 0) tables.Add(new List<Match>());
+                tables[tables.Count - 1].Add(m);
+                last = m.Index + m.Length;
+            }
+            return tables;
+        }
+
+        public int Count => Find(Rtf.Merge(doc.Body, doc.Header, doc.HeaderAlignment)).Count;
+
+        /// <summary>Table <paramref name="Index"/> (from 1) of the document.</summary>
+        public Table Item(int Index)
+        {
+            if (Index < 1 || Index > Count) throw new ArgumentOutOfRangeException(nameof(Index));
+            while (doc.TableList.Count < Index) doc.TableList.Add(new Table());
+            return doc.TableList[Index - 1];
+        }
+
+        /// <summary>Writes the formatting set on each table into its rows: fit to the text width, cell padding, row height rule.</summary>
+        internal static string Format(string rtf, List<Table> settings)
+        {
+            var tables = Find(rtf);
+            var sb = new StringBuilder();
+            int pos = 0;
+            for (int t = 0; t < tables.Count && t < settings.Count; t++)
+            {
+                var set = settings[t];
+                foreach (var m in tables[t])
+                {
+                    sb.Append(rtf, pos, m.Index - pos);
+                    string row = m.Value;
+                    if (set.Rows.HeightRule == WdRowHeightRule.wdRowHeightAuto) row = Regex.Replace(row, @"\\trrh-?\d+", "");
+                    if (set.Fit == WdAutoFitBehavior.wdAutoFitWindow)
+                    {
+                        var edges = Regex.Matches(row, @"\\cellx(\d+)");
+                        double right = edges.Count > 0 ? double.Parse(edges[edges.Count - 1].Groups[1].Value) : 0;
+                        // the text width of a letter page with the default 1.25 inch margins, in twips
+                        if (right > 0) row = Regex.Replace(row, @"\\cellx(\d+)", x => @"\cellx" + (int)Math.Round(double.Parse(x.Groups[1].Value) * 8640 / right));
+                    }
+                    string pad = (set.AllowAutoFit ? @"\trautofit1" : "")
+                        + @"\trpaddl" + (int)Math.Round(set.LeftPadding * 20) + @"\trpaddr" + (int)Math.Round(set.RightPadding * 20) + @"\trpaddfl3\trpaddfr3";
+                    sb.Append(@"\trowd").Append(pad).Append(row.Substring(6));
+                    pos = m.Index + m.Length;
+                }
+            }
+            sb.Append(rtf, pos, rtf.Length - pos);
+            return sb.ToString();
+        }
     }
 
     public class Table
     {
-        public void AutoFitBehavior(WdAutoFitBehavior Behavior) { }
+        internal WdAutoFitBehavior Fit = WdAutoFitBehavior.wdAutoFitFixed;
+        public void AutoFitBehavior(WdAutoFitBehavior Behavior) { Fit = Behavior; }
         public bool AllowAutoFit { get; set; }
         public float LeftPadding { get; set; }
         public float RightPadding { get; set; }
         public Rows Rows { get; } = new Rows();
     }
 
-    public class Rows { public WdRowHeightRule HeightRule { get; set; } }
+    public class Rows { public WdRowHeightRule HeightRule { get; set; } = WdRowHeightRule.wdRowHeightAtLeast; }
 
     public class Window
     {

@@ -48,7 +48,7 @@ Partial Module Reports
             Dim fileNameRef As String
             ' Only the bare file name is kept, so the pieces land in the temporary folder and not
             ' beside the target file. Example: "C:\Jobs\Quay.doc" becomes folderLoc + "Quay.doc".
-            fileNameRef = folderLoc + fileName.Substring(fileName.LastIndexOf("\") + 1)
+            fileNameRef = folderLoc + fileName.Substring(fileName.LastIndexOfAny({"\"c, "/"c}) + 1)
 
 
             Dim reportCount As Integer
@@ -575,9 +575,9 @@ Partial Module Reports
             bindingFlagsmeth = Reflection.BindingFlags.InvokeMethod
             Dim bindingFlagsProperty As Reflection.BindingFlags
             bindingFlagsProperty = Reflection.BindingFlags.GetProperty
-            ' Word is late-bound through its ProgID, so this needs Word installed and registered.
-            ' Every member is reached through InvokeMember.
-            Dim objWordType As Object = Type.GetTypeFromProgID("Word.Application")
+            ' Word is late-bound: the class that carries the ProgID "Word.Application" (there is no
+            ' COM registry to look it up in). Every member is reached through InvokeMember.
+            Dim objWordType As Object = GetType(Word.Application)
             Dim objWord As Object = Activator.CreateInstance(objWordType)
             Dim objWordDoc = objWord.GetType().InvokeMember("Documents", _
                 System.Reflection.BindingFlags.InvokeMethod Or _

@@ -119,6 +119,7 @@ Partial Module Reports
                 ' Per-page name, e.g. "out.doc" page 0 gives "out.doc0_tmp.rtf".
                 Dim tmpName As String = fileName & pageNum.ToString() & "_tmp.rtf"
                 subreport.ExportToRtf(tmpName)
+                doc.Paragraphs.Last.Range.InsertFile(tmpName)
                 File.Delete(tmpName)
             Next
             doc.SaveAs(FileName:=fileName)
