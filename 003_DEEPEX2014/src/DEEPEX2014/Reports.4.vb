@@ -394,9 +394,13 @@ Partial Module Reports
                     Return Nothing
                 End If
                 rp.CreateDocument()
-                Dim rp0 As DevExpress.XtraReports.UI.XtraReport = createReportFromTemplate(templ, 0, True, False, OptionIncludeWallElementsB)
-
-                rp.Pages.AddRange(rp0.Pages)
+                ' The base section's own chapters, built with the flags of the later sections and
+                ' rendered before their pages are appended.
+                Dim rp0 As DevExpress.XtraReports.UI.XtraReport = createReportFromTemplate(templ, Math.Min(i, Project3D.DesignSections.GetUpperBound(0)), False, True, OptionIncludeWallElementsB)
+                If rp0 IsNot Nothing Then
+                    rp0.CreateDocument()
+                    rp.Pages.AddRange(rp0.Pages)
+                End If
 
                 ' Starts after the section already used as the base. When no section was
                 ' calculated, i is past the upper bound and this loop does not run.
