@@ -61,4 +61,33 @@ Public Class BuildingDamageTests
         Assert.Equal(dev / (L / Math.Cos(Math.Atan(slope))), Q.SettleDamage.Beta, 9)
         Assert.InRange(Q.SettleDamage.DamageIndexMax, 0, 5)
     End Sub
+
+    <Fact>
+    Public Sub ALimitTickedAndTypedInTheAlertSetFlagsAReadingPastIt()
+        ' The program's standard alert set (20 mm settlement), opened as the alert sets' Edit opens
+        ' it; the third category's horizontal limit is ticked and typed as the grid takes a click
+        ' and keys, kept on OK and asked for the level of a reading 7.2 mm aside, 1 mm down.
+        Dim start As New FormHandlersTests()
+        Dim S As New MOD_BuildingClassification.BuildingDamageActionLevelLimitSet(True)
+        S.SetAttikoMetroStandardSets(20.0, 1 / 700.0)
+        FormHandlersTests.OpenDialog("FRM_BuildingDamageActionLimitProfile",
+            Sub(f)
+                Dim D As DataGridView = FormHandlersTests.M(f, "DGV_BASICS")
+                ' the click on the box: the grid hands it to the cell's OnContentClick
+                D.CurrentCell = D(11, 2)
+                GetType(DataGridViewCell).GetMethod("OnContentClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(D.CurrentCell, {New DataGridViewCellEventArgs(11, 2)})
+                D.EndEdit()
+                For Each cv In {(12, "5"), (13, "1000")}
+                    D.CurrentCell = D(cv.Item1, 2)
+                    D.BeginEdit(True)
+                    D.EditingControl.Text = cv.Item2
+                    D.EndEdit()
+                Next
+                CType(FormHandlersTests.M(f, "BTNOk"), Button).PerformClick()
+            End Sub, S)
+        Assert.True(S.LIMITS(2).HorizontalLimits.IsActive)
+        Assert.Equal(5.0, S.LIMITS(2).HorizontalLimits.ValMin)
+        Assert.Equal(3, S.ReturnAlertMaxLevelTopo(7.2, 0.0, -1.0))
+        Assert.Equal(1, S.ReturnAlertMaxLevelTopo(3.0, 0.0, -1.0))
+    End Sub
 End Class

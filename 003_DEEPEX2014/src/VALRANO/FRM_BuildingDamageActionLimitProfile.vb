@@ -102,9 +102,10 @@ Public Class FRM_BuildingDamageActionLimitProfile
                 row.PercentMax = CDbl(D(4, i).Value)
                 row.PercentMax *= 0.01
 
-                ' Loaded cells hold the integer 1 or 0, while toggled cells hold the column's
-                ' "1"/"0" strings. Both compare equal to 1 when checked.
-                If D(5, i).Value = 1 Then
+                ' Loaded cells hold the integer 1 or 0; a toggled cell holds the column's "1"/"0"
+                ' strings, or True/False where the grid keeps the box's own value (Mono), which
+                ' compares unequal to 1. CBool reads all three.
+                If CBool(D(5, i).Value) Then
                     row.SettlementLimits.IsActive = True
                 Else
                     row.SettlementLimits.IsActive = False
@@ -112,7 +113,7 @@ Public Class FRM_BuildingDamageActionLimitProfile
                 row.SettlementLimits.ValMin = CDbl(D(6, i).Value)
                 row.SettlementLimits.ValMax = CDbl(D(7, i).Value)
 
-                If D(8, i).Value = 1 Then
+                If CBool(D(8, i).Value) Then
                     row.DistortionLimits.IsActive = True
                 Else
                     row.DistortionLimits.IsActive = False
@@ -120,7 +121,7 @@ Public Class FRM_BuildingDamageActionLimitProfile
                 row.DistortionLimits.ValMin = CDbl(D(9, i).Value)
                 row.DistortionLimits.ValMax = CDbl(D(10, i).Value)
 
-                If D(11, i).Value = 1 Then
+                If CBool(D(11, i).Value) Then
                     row.HorizontalLimits.IsActive = True
                 Else
                     row.HorizontalLimits.IsActive = False
@@ -128,7 +129,7 @@ Public Class FRM_BuildingDamageActionLimitProfile
                 row.HorizontalLimits.ValMin = CDbl(D(12, i).Value)
                 row.HorizontalLimits.ValMax = CDbl(D(13, i).Value)
 
-                If D(14, i).Value = 1 Then
+                If CBool(D(14, i).Value) Then
                     row.TotalDisplacementLimits.IsActive = True
                 Else
                     row.TotalDisplacementLimits.IsActive = False
