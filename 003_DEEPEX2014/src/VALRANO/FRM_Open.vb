@@ -50,8 +50,9 @@ Public Class FRM_Open
                 hasconf = True
             End If
             If hasconf = True Then
-                Dim res() As String = d.Split("\"c)
-                ' The listed text is the last path segment. The selection handler rebuilds the
+                Dim res() As String = d.Split("\"c, "/"c)
+                ' The listed text is the last path segment ("\" or "/" apart, as the system lists
+                ' folders). The selection handler rebuilds the
                 ' path as DataPath + name, e.g. C:\Data\ + P1 gives C:\Data\P1\conf.xml, so
                 ' DataPath needs a trailing backslash.
                 Dim name As String = res(res.Length - 1)
