@@ -73,6 +73,8 @@ Public Class BuildingDamageTests
         FormHandlersTests.OpenDialog("FRM_BuildingDamageActionLimitProfile",
             Sub(f)
                 Dim D As DataGridView = FormHandlersTests.M(f, "DGV_BASICS")
+                ' an active limit is shown ticked
+                Assert.Equal(CObj(True), D(5, 0).FormattedValue)
                 ' the click on the box: the grid hands it to the cell's OnContentClick
                 D.CurrentCell = D(11, 2)
                 GetType(DataGridViewCell).GetMethod("OnContentClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(D.CurrentCell, {New DataGridViewCellEventArgs(11, 2)})

@@ -50,31 +50,33 @@ Public Class FRM_BuildingDamageActionLimitProfile
             ' Fractions are shown as percentages, so 0.25 is shown as 25.
             D(3, iR).Value = r.PercentMin * 100
             D(4, iR).Value = r.PercentMax * 100
+            ' The boxes get True/False, which every grid shows as ticked or clear; Mono's grid
+            ' shows neither for the column's "1"/"0".
             If r.SettlementLimits.IsActive Then
-                D(5, iR).Value = 1
+                D(5, iR).Value = True
             Else
-                D(5, iR).Value = 0
+                D(5, iR).Value = False
             End If
             D(6, iR).Value = r.SettlementLimits.ValMin
             D(7, iR).Value = r.SettlementLimits.ValMax
             If r.DistortionLimits.IsActive Then
-                D(8, iR).Value = 1
+                D(8, iR).Value = True
             Else
-                D(8, iR).Value = 0
+                D(8, iR).Value = False
             End If
             D(9, iR).Value = r.DistortionLimits.ValMin
             D(10, iR).Value = r.DistortionLimits.ValMax
             If r.HorizontalLimits.IsActive Then
-                D(11, iR).Value = 1
+                D(11, iR).Value = True
             Else
-                D(11, iR).Value = 0
+                D(11, iR).Value = False
             End If
             D(12, iR).Value = r.HorizontalLimits.ValMin
             D(13, iR).Value = r.HorizontalLimits.ValMax
             If r.TotalDisplacementLimits.IsActive Then
-                D(14, iR).Value = 1
+                D(14, iR).Value = True
             Else
-                D(14, iR).Value = 0
+                D(14, iR).Value = False
             End If
             D(15, iR).Value = r.TotalDisplacementLimits.ValMin
             D(16, iR).Value = r.TotalDisplacementLimits.ValMax
@@ -102,9 +104,9 @@ Public Class FRM_BuildingDamageActionLimitProfile
                 row.PercentMax = CDbl(D(4, i).Value)
                 row.PercentMax *= 0.01
 
-                ' Loaded cells hold the integer 1 or 0; a toggled cell holds the column's "1"/"0"
-                ' strings, or True/False where the grid keeps the box's own value (Mono), which
-                ' compares unequal to 1. CBool reads all three.
+                ' Loaded cells hold True or False; a toggled cell holds the column's "1"/"0"
+                ' strings, or True/False where the grid keeps the box's own value (Mono). CBool
+                ' reads both.
                 If CBool(D(5, i).Value) Then
                     row.SettlementLimits.IsActive = True
                 Else
