@@ -8,130 +8,133 @@ Partial Module Reports
     End Class
 End Module
 Partial Module Reports
+    ' The report template's section codes (FRM_Reports.SECN_...) under the names createReportFromTemplate
+    ' gives them, the codes the Word export (Reports.vb) reads for the same chapters; the entries that
+    ' only skip have no template code and take values above it.
     Partial Class ReportContent
         Public Enum sectionTypes
-            TableOfContents_Index
-            basicsAndUnits
-            scope
-            references
-            codes
-            generalAssumptions
-            designParameters
-            structuralMaterials
-            struts
-            slabs
-            tiebacks
-            Non_Helical_Pile_Section_Definition
-            Helicals
-            waleSectionDefinitions
-            WaleSupportSectionDefinitions
-            Footings
-            PointLoads
-            AreaLoads
-            Vehicles
-            Buildings
-            FRAME_3D_RESULTS_PLAN_SUMMARY
-            FRAME_3D_RESULTS_ENVELOPES_SKETCH
-            FRAME_3D_RESULTS_WALLS
-            FRAME_3D_CONNECTIONS_SUMMARY_TABLE
-            FRAME_3D_CONNECTIONS_INDIVIDUAL_PANELS
-            COST_SUMMARY_HORIZONTAL
-            COST_SUMMARY_SUPPORT
-            COST_SUMMARY_WALERS
-            COST_SUMMARY_SHEETING
-            COST_SUMMARY_EXCAVATION
-            COST_SUMMARY_GROUTING
-            standardBuildingDamageAssessment
-            ExtendedBuildingDamageAssessment
-            BuildingCostEstimation
-            LaggingResults
-            RT_PILE_STRESS_POINTS_WALL_PILES_DESIGN_SECTION
-            RT_PILE_STRESS_POINTS_WALL_PILES_LATERAL_DESIGN_SECTION
-            RT_PILE_SUMMARY_EACH_STAGE
-            RT_FEM_STAGE_PLOTS
-            RT_FEM_STAGE_PLOTS_BM
-            RT_FEM_STAGE_PLOTS_SF
-            RT_FEM_STAGE_PLOTS_SOIL_MOM
-            RT_FEM_STAGE_PLOTS_MOM_PILE
-            RT_FEM_STAGE_PLOTS_STRESS_PILE
-            RT_FEM_STAGE_PLOTS_DEFLECTION_SOIL_PILE
-            RT_FEM_STAGE_PLOTS_ACTIVE_BRACING_LOADS_PILE
-            RT_FEM_STAGE_PLOTS_PASSIVE_BRACING_LOADS_PILE
-            RT_FEM_STAGE_PLOTS_BM_DEFLECTION_PILE_LAGGING
-            RT_FEM_STAGE_PLOTS_SF_DEFLECTION_PILE_LAGGING
-            RT_FEM_DISPLACEMENT_NODE
-            RT_FEM_STRESS_PER_NODE
-            TUNNEL_INSTANCE_SEGMENTAL_ORIGIN
-            TUNNEL_INSTANCE_TBM_EQUATIONS_ORIGIN
-            TUNNEL_INSTANCE_CRITICAL_GASKET_ORIGIN
-            SUBWAY_DAMAGE_SUMMARY
-            UTILITY_ALL_DAMAGE_SUMMARY
-            SUBWAY_OPERATIONAL_ANALYSIS_SUMMARY
-            HDD_FRACTURE_SUMMARY
-            HDD_FRACTURE_SUMMARY_WITH_GRAPHS_ALTERNATE
-            HDD_FRACTURE_SUMMARY_WITH_GRAPHS_BLANK
-            HDD_FRACTURE_SUMMARY_WITH_GRAPHS
-            Nailer
-            HydraulicFracturingOptimization
-            UtilityGasketInstance
-            UtilityGasketInstanceWithMgt
-            CRITICAL_GASKET
-            Index
-            soilLayers
-            soilTypes
-            supportProperties
-            SeismicParameters
-            wallSections
-            lineLoads
-            surcharges
-            Moments
-            TrainLoads
-            allStageSketches
-            allStageSketchesBOT
-            allStageCoordinates
-            stageGraphs
-            surfaceSettlement
-            CloughDXH_Basal
-            CloughDX_Basal
-            cantileverShadingGraphs
-            supportedShadingGraphs
-            footingShadingGraphs
-            pointLoadShadingGraphs
-            surchargeShadingGraphs
-            waterLevelsShadingGraphs
-            PrescribedConditions
-            reactions
-            stressChecks
-            Capacities
-            designCodes
-            LocalWallSection
-            Stage_sketches
-            LOCAL_STAGE_EQUATIONS_Critical
-            LOCAL_STAGE_EQUATIONS_SUPPORTS
-            LOCAL_STAGE_EQUATIONS_WALLS
-            LOCAL_STAGE_EQUATIONS_WALERS
-            LOCAL_STAGE_EQUATIONS_STRUTS
-            StageAssumptions
-            Non_Helical_Analysis_Table
-            detailResults
-            toeStability
-            quickSummary
-            DETAILED_INPUT_OUTPUT_BY_STAGE
-            calculationWarnings
-            slopeAssumptions
-            Slope_sketches
-            Slopestability
-            SoilNailAnalysis
-            SoilNailResultsGraphs
-            SoilNailindividualResults
-            WaleCapacities
-            HeelBlockCapacities
-            costSummary
-            costBreakdown_Walls
-            costBreakdown_supports
-            costBreakdown_excavation
-            costBreakdown_dewatering
-            costBreakdown_waleBeam
+            TableOfContents_Index = 59
+            basicsAndUnits = 60
+            scope = 61
+            references = 62
+            codes = 63
+            generalAssumptions = 64
+            designParameters = 65
+            structuralMaterials = 8
+            struts = 12
+            slabs = 13
+            tiebacks = 14
+            Non_Helical_Pile_Section_Definition = 110
+            Helicals = 71
+            waleSectionDefinitions = 68
+            WaleSupportSectionDefinitions = 78
+            Footings = 17
+            PointLoads = 20
+            AreaLoads = 21
+            Vehicles = 19
+            Buildings = 18
+            FRAME_3D_RESULTS_PLAN_SUMMARY = 88
+            FRAME_3D_RESULTS_ENVELOPES_SKETCH = 89
+            FRAME_3D_RESULTS_WALLS = 91
+            FRAME_3D_CONNECTIONS_SUMMARY_TABLE = 132
+            FRAME_3D_CONNECTIONS_INDIVIDUAL_PANELS = 133
+            COST_SUMMARY_HORIZONTAL = 98
+            COST_SUMMARY_SUPPORT = 100
+            COST_SUMMARY_WALERS = 101
+            COST_SUMMARY_SHEETING = 99
+            COST_SUMMARY_EXCAVATION = 102
+            COST_SUMMARY_GROUTING = 103
+            standardBuildingDamageAssessment = 106
+            ExtendedBuildingDamageAssessment = 107
+            BuildingCostEstimation = 185
+            LaggingResults = 105
+            RT_PILE_STRESS_POINTS_WALL_PILES_DESIGN_SECTION = 113
+            RT_PILE_STRESS_POINTS_WALL_PILES_LATERAL_DESIGN_SECTION = 114
+            RT_PILE_SUMMARY_EACH_STAGE = 186
+            RT_FEM_STAGE_PLOTS = 116
+            RT_FEM_STAGE_PLOTS_BM = 117
+            RT_FEM_STAGE_PLOTS_SF = 118
+            RT_FEM_STAGE_PLOTS_SOIL_MOM = 119
+            RT_FEM_STAGE_PLOTS_MOM_PILE = 120
+            RT_FEM_STAGE_PLOTS_STRESS_PILE = 121
+            RT_FEM_STAGE_PLOTS_DEFLECTION_SOIL_PILE = 122
+            RT_FEM_STAGE_PLOTS_ACTIVE_BRACING_LOADS_PILE = 123
+            RT_FEM_STAGE_PLOTS_PASSIVE_BRACING_LOADS_PILE = 124
+            RT_FEM_STAGE_PLOTS_BM_DEFLECTION_PILE_LAGGING = 125
+            RT_FEM_STAGE_PLOTS_SF_DEFLECTION_PILE_LAGGING = 126
+            RT_FEM_DISPLACEMENT_NODE = 130
+            RT_FEM_STRESS_PER_NODE = 131
+            TUNNEL_INSTANCE_SEGMENTAL_ORIGIN = 193
+            TUNNEL_INSTANCE_TBM_EQUATIONS_ORIGIN = 194
+            TUNNEL_INSTANCE_CRITICAL_GASKET_ORIGIN = 195
+            SUBWAY_DAMAGE_SUMMARY = 188
+            UTILITY_ALL_DAMAGE_SUMMARY = 187
+            SUBWAY_OPERATIONAL_ANALYSIS_SUMMARY = 192
+            HDD_FRACTURE_SUMMARY = 197
+            HDD_FRACTURE_SUMMARY_WITH_GRAPHS_ALTERNATE = 200
+            HDD_FRACTURE_SUMMARY_WITH_GRAPHS_BLANK = 199
+            HDD_FRACTURE_SUMMARY_WITH_GRAPHS = 198
+            Nailer = 201
+            HydraulicFracturingOptimization = 202
+            UtilityGasketInstance = 203
+            UtilityGasketInstanceWithMgt = 204
+            CRITICAL_GASKET = 205
+            Index = 58
+            soilLayers = 6
+            soilTypes = 7
+            supportProperties = 27
+            SeismicParameters = 66
+            wallSections = 9
+            lineLoads = 33
+            surcharges = 34
+            Moments = 76
+            TrainLoads = 109
+            allStageSketches = 87
+            allStageSketchesBOT = 190
+            allStageCoordinates = 108
+            stageGraphs = 31
+            surfaceSettlement = 72
+            CloughDXH_Basal = 73
+            CloughDX_Basal = 74
+            cantileverShadingGraphs = 41
+            supportedShadingGraphs = 42
+            footingShadingGraphs = 43
+            pointLoadShadingGraphs = 44
+            surchargeShadingGraphs = 45
+            waterLevelsShadingGraphs = 46
+            PrescribedConditions = 35
+            reactions = 37
+            stressChecks = 38
+            Capacities = 39
+            designCodes = 5
+            LocalWallSection = 24
+            Stage_sketches = 25
+            LOCAL_STAGE_EQUATIONS_Critical = 93
+            LOCAL_STAGE_EQUATIONS_SUPPORTS = 94
+            LOCAL_STAGE_EQUATIONS_WALLS = 95
+            LOCAL_STAGE_EQUATIONS_WALERS = 96
+            LOCAL_STAGE_EQUATIONS_STRUTS = 97
+            StageAssumptions = 26
+            Non_Helical_Analysis_Table = 112
+            detailResults = 30
+            toeStability = 29
+            quickSummary = 28
+            DETAILED_INPUT_OUTPUT_BY_STAGE = 129
+            calculationWarnings = 77
+            slopeAssumptions = 48
+            Slope_sketches = 49
+            Slopestability = 50
+            SoilNailAnalysis = 67
+            SoilNailResultsGraphs = 75
+            SoilNailindividualResults = 70
+            WaleCapacities = 69
+            HeelBlockCapacities = 79
+            costSummary = 81
+            costBreakdown_Walls = 82
+            costBreakdown_supports = 84
+            costBreakdown_excavation = 83
+            costBreakdown_dewatering = 85
+            costBreakdown_waleBeam = 86
         End Enum
     End Class
 End Module
