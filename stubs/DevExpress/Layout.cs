@@ -62,6 +62,8 @@ namespace DevExpress.XtraReports.UI
         {
             NewPage(false);
             Flow(report, report.Margins.Left);
+            // A report whose bands hold no controls has no pages (pages of other reports can be added to it).
+            if (pages.Count == 1 && page.Items.Count == 0 && report.Bands.Cast<Band>().All(b => b.Controls.Count == 0)) pages.Clear();
             return pages;
         }
 

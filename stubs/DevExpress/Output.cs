@@ -205,6 +205,8 @@ namespace DevExpress.XtraReports.UI
                 pp.Height = XUnit.FromInch(p.Height / 100.0);
                 using (var g = XGraphics.FromPdfPage(pp)) PageDrawer.Draw(report, i, new PdfCanvas(g));
             }
+            // a PDF holds at least one page: an empty report gives a blank one
+            if (report.Pages.Count == 0) doc.AddPage();
             doc.Save(stream, false);
         }
     }
