@@ -85,5 +85,11 @@ Public Class FEM2DAnalysisTests
         Assert.True(dx(0, 1) > 0 AndAlso dx(0, 1) > dx(20, 1) AndAlso dx(20, 1) > 0, "wall dx " & dx(0, 1) & " " & dx(20, 1))
         Dim maxM = Function(stg As Integer) Enumerable.Range(0, M.GetLength(0)).Max(Function(k) Math.Abs(M(k, stg)))
         Assert.True(maxM(1) > maxM(0) AndAlso maxM(1) > 0.1, "moments " & maxM(0) & " " & maxM(1))
+        ' The model is in kips and feet: the soil's c of 200 psf goes out as 0.2 ksf, and the wall
+        ' interface (the smooth wall's 5 % of the soil's strength) as 0.05 x 0.2 = 0.01 ksf, not 10.
+        Dim model = DS.FEMgetModelFolder(0).Replace("\", "/")
+        Assert.Contains(" 0.2 ", IO.File.ReadAllLines(model & "/materials.txt").First(Function(l) l.StartsWith("MohrCoulombOpt")))
+        Dim joint = IO.File.ReadAllLines(model & "/elements.txt").First(Function(l) l.StartsWith("ZeroThickInterface")).Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
+        Assert.Equal(0.01, CDbl(joint(9)), 6)
     End Sub
 End Class

@@ -1016,13 +1016,13 @@ Namespace DEEPEX2014
 
                         If mysoils(index).SoilType = 1 And mysoils(index).IsUndrained Then
 
-                            c = percentageinterface * mysoils(index).Su
+                            c = percentageinterface * mysoils(index).Su * DS.ProjectInfo.ConvC
                             phi = percentageinterface * 10 ' no static friction
                             phi_b = percentageinterface * 10 '
 
                         Else
 
-                            c = percentageinterface * mysoils(index).c
+                            c = percentageinterface * mysoils(index).c * DS.ProjectInfo.ConvC
                             phi = percentageinterface * mysoils(index).FR
                             phi_b = percentageinterface * mysoils(index).FR
 

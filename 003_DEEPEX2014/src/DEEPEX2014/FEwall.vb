@@ -379,11 +379,11 @@ Public Class FEwall
                 'ASSUMING THAT CONTACT LEFT and Contact RIGHT are same size, which I don't believe to be true for all cases.
                 Dim krlim, krinf, phic As Double
                 If mysoils(zone).SoilType = 1 And mysoils(zone).IsUndrained Then
-                    phic = percentageinterface * mysoils(zone).Su
+                    phic = percentageinterface * mysoils(zone).Su * DS.ProjectInfo.ConvC
                     krlim = percentageinterface * 10
                     krinf = percentageinterface * 10
                 Else
-                    phic = percentageinterface * mysoils(zone).c
+                    phic = percentageinterface * mysoils(zone).c * DS.ProjectInfo.ConvC
                     krlim = percentageinterface * mysoils(zone).FR
                     krinf = percentageinterface * mysoils(zone).FR
                 End If
@@ -428,11 +428,11 @@ Public Class FEwall
                 'ASSUMING THAT CONTACT LEFT and Contact RIGHT are same size, which I don't believe to be true for all cases.
                 Dim krlim, krinf, phic As Double
                 If mysoils(zone).SoilType = 1 And mysoils(zone).IsUndrained Then
-                    phic = percentageinterface * mysoils(zone).Su
+                    phic = percentageinterface * mysoils(zone).Su * DS.ProjectInfo.ConvC
                     krlim = percentageinterface * 10
                     krinf = percentageinterface * 10
                 Else
-                    phic = percentageinterface * mysoils(zone).c
+                    phic = percentageinterface * mysoils(zone).c * DS.ProjectInfo.ConvC
                     krlim = percentageinterface * mysoils(zone).FR
                     krinf = percentageinterface * mysoils(zone).FR
                 End If
