@@ -80,8 +80,9 @@ Partial Public Class FemSolver
 
                 Dim stiff As DenseMatrix = DenseMatrix.Create(totalNdofs, totalNdofs, 0.0)
                 Dim f_int As DenseMatrix = DenseMatrix.Create(totalNdofs, 1, 0.0)
+                ' Krylov's (2) fallback, Newton with line search, takes the tangent as 0 does
                 Select Case SolverAlgorithm
-                    Case 0
+                    Case 0, 2
                         elements(j).calculateStiffnessForce(dispF, stiff, f_int)
                     Case 1
                         elements(j).calculateStiffnessForceElastic(dispF, stiff, f_int)

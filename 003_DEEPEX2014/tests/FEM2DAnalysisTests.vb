@@ -47,9 +47,10 @@ Public Class FEM2DAnalysisTests
         ' to it before PerformFEM: the model bottom below the wall tip, the wall results, the walls
         ' active by stage, the support results, the wall's elevations and result arrays.
         DS.UseFE = True
-        ' A second stage, as the Add stage command makes it, digs the right side 10 ft down; the
+        ' A second stage, as the Add stage command makes it, digs the right side 20 ft down; the
         ' water stands 20 ft down, the wall is in from the first stage. The soils: a stiff clay,
-        ' c = 200 psf (about 10 kPa), phi = 28.
+        ' c = 200 psf (about 10 kPa), phi = 28. The cut's last substeps don't converge with the
+        ' Krylov solver alone: the stage's default combination tries them again with Newton.
         For Each s In Project3D.Soils
             s.c = 200
             s.FR = 28
@@ -57,7 +58,7 @@ Public Class FEM2DAnalysisTests
         DS.AddStage(Project3D, "")
         DS.Nstages = DS.GetNumberOfStages()
         For k = 0 To DS.Staging(0).S(1).SurfaceR.GetUpperBound(0)
-            DS.Staging(0).S(1).SurfaceR(k).Y = -10
+            DS.Staging(0).S(1).SurfaceR(k).Y = -20
         Next
         For Each st In DS.Staging(0).S
             st.BaseWallIsActive = True

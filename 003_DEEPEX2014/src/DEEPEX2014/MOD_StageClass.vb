@@ -575,7 +575,11 @@ Partial Public Module MOD_StageClass
         Public algorithm_linesearch As Integer = 0
         Public algorithm_modified As Integer = 1
         Public algorithm_krylov As Integer = 2
-        Public combineAlgos As Boolean
+        ''' <summary>
+        ''' On by default, as the section's FEMcombinealgorithms and the engine's own stage: a
+        ''' Krylov substep that fails is tried again with Newton and line search.
+        ''' </summary>
+        Public combineAlgos As Boolean = True
 
         ''' <summary>
         ''' substepMethod defaults to 0, the value held in substepMethod_onlyDecrease.
