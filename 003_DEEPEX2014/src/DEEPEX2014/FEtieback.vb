@@ -30,7 +30,7 @@ Friend Class FEtieback
         Me.yfree = Math.Round(yfree, tolgeo)
         Me.xfixed = Math.Round(xfixed, tolgeo)
         Me.yfixed = Math.Round(yfixed, tolgeo)
-        WallIndex = CInt(wallindex)
+        Me.WallIndex = CInt(wallindex)
         istieback = True
         ' L is the bonded length from the free point to the fixed point, not the length from the
         ' wall head.
