@@ -47,9 +47,10 @@ Public Class FEM2DAnalysisTests
         ' to it before PerformFEM: the model bottom below the wall tip, the wall results, the walls
         ' active by stage, the support results, the wall's elevations and result arrays.
         DS.UseFE = True
-        ' A second stage, as the Add stage command makes it, digs the right side 10 ft down; the
+        ' A second stage, as the Add stage command makes it, digs the right side 20 ft down; the
         ' water stands 20 ft down, the wall is in from the first stage. The soils: a stiff clay,
-        ' c = 200 psf (about 10 kPa), phi = 28.
+        ' c = 200 psf (about 10 kPa), phi = 28. The cut's last substeps don't converge with the
+        ' Krylov solver alone: the stage's default combination tries them again with Newton.
         For Each s In Project3D.Soils
             s.c = 200
             s.FR = 28
@@ -57,7 +58,7 @@ Public Class FEM2DAnalysisTests
         DS.AddStage(Project3D, "")
         DS.Nstages = DS.GetNumberOfStages()
         For k = 0 To DS.Staging(0).S(1).SurfaceR.GetUpperBound(0)
-            DS.Staging(0).S(1).SurfaceR(k).Y = -10
+            DS.Staging(0).S(1).SurfaceR(k).Y = -20
         Next
         For Each st In DS.Staging(0).S
             st.BaseWallIsActive = True
@@ -85,5 +86,11 @@ Public Class FEM2DAnalysisTests
         Assert.True(dx(0, 1) > 0 AndAlso dx(0, 1) > dx(20, 1) AndAlso dx(20, 1) > 0, "wall dx " & dx(0, 1) & " " & dx(20, 1))
         Dim maxM = Function(stg As Integer) Enumerable.Range(0, M.GetLength(0)).Max(Function(k) Math.Abs(M(k, stg)))
         Assert.True(maxM(1) > maxM(0) AndAlso maxM(1) > 0.1, "moments " & maxM(0) & " " & maxM(1))
+        ' The model is in kips and feet: the soil's c of 200 psf goes out as 0.2 ksf, and the wall
+        ' interface (the smooth wall's 5 % of the soil's strength) as 0.05 x 0.2 = 0.01 ksf, not 10.
+        Dim model = DS.FEMgetModelFolder(0).Replace("\", "/")
+        Assert.Contains(" 0.2 ", IO.File.ReadAllLines(model & "/materials.txt").First(Function(l) l.StartsWith("MohrCoulombOpt")))
+        Dim joint = IO.File.ReadAllLines(model & "/elements.txt").First(Function(l) l.StartsWith("ZeroThickInterface")).Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
+        Assert.Equal(0.01, CDbl(joint(9)), 6)
     End Sub
 End Class
