@@ -5,6 +5,8 @@ Imports MathNet.Numerics.LinearAlgebra.Double
 ''' belongs to is taken from the coordinates, so any mid-node order works. Four integration
 ''' points, each with its own copy of the material law (3D calls). Kx, Ky, Kz are the
 ''' permeabilities and rho the mass density. Stress rows give per point Sxx Syy Szz Sxy Szx Syz.
+''' The pore pressure at each point comes from the nodal pressures of a flow stage (addPsteady)
+''' or, for an imposed pressure field, from the four point values part 003 writes (addImposedPressure).
 ''' </summary>
 Public Class TetrahedralQuad
     Inherits Element
@@ -13,7 +15,7 @@ Public Class TetrahedralQuad
     Dim Ngp(3, 9), dN(3, 2, 9), wgp(3) As Double
     Dim Fi As DenseMatrix = DenseMatrix.Create(30, 1, 0), Fitemp As DenseMatrix = DenseMatrix.Create(30, 1, 0)
     Dim bf(2) As Double
-    Dim psteady(9) As Double
+    Dim pw(3) As Double
     Dim edgeA(9), edgeB(9) As Integer
     Dim Simp As StressState3D
 
@@ -111,10 +113,7 @@ Public Class TetrahedralQuad
                 dev(r) = de(r, 0)
             Next
             laws(g).CalculationSn3D(dev, Sn)
-            Dim p As Double = 0
-            For i = 0 To 9
-                p += Ngp(g, i) * psteady(i)
-            Next
+            Dim p As Double = pw(g)
             If undrained Then p -= laws(g).getexcessPorePressure(dev(0) + dev(1) + dev(2))
             Dim sig As DenseMatrix = DenseMatrix.Create(6, 1, 0)
             For r = 0 To 5
@@ -202,8 +201,16 @@ Public Class TetrahedralQuad
         Next
     End Sub
     Public Overrides Sub addPsteady(ByRef psteady As List(Of Double))
-        For i = 0 To 9
-            Me.psteady(i) = psteady(i)
+        For g = 0 To 3
+            pw(g) = 0
+            For i = 0 To 9
+                pw(g) += Ngp(g, i) * psteady(i)
+            Next
+        Next
+    End Sub
+    Public Overrides Sub addImposedPressure(ByRef pimp() As Double)
+        For g = 0 To 3
+            pw(g) = pimp(g)
         Next
     End Sub
     Public Overrides Function getCflow(i As Integer, j As Integer)
