@@ -2,8 +2,8 @@ Imports MathNet.Numerics.LinearAlgebra.Double
 
 ''' <summary>
 ''' Stress integration with a Lode-dependent hardening shear surface, an ultimate surface q = qa and
-''' an elliptic cap, with tension positive. Six-component vectors are ordered xx, yy, zz, xy, xz,
-''' yz. Step results live in the temp fields until update() commits them, and the moduli, G and K
+''' an elliptic cap, with tension positive. Six-component vectors are ordered xx, yy, zz, xy, yz,
+''' zx. Step results live in the temp fields until update() commits them, and the moduli, G and K
 ''' follow pf.
 ''' </summary>
 Public Class SmoothSoilHardening
@@ -1581,9 +1581,9 @@ Public Class SmoothSoilHardening
 
         Dim p As Double = (s(0) + s(1) + s(2)) / 3
 
-        ' This is the determinant of the deviator with s(3) as xy, s(4) as xz and s(5) as yz. It
-        ' fixes the shear order of every six-component vector in the class.
-        calcJ3 = (s(0) - p) * ((s(1) - p) * (s(2) - p) - s(5) ^ 2) - s(3) * (s(3) * (s(2) - p) - s(5) * s(4)) + s(4) * (s(3) * (s(5)) - (s(1) - p) * (s(4)))
+        ' This is the determinant of the deviator with s(3) as xy, s(4) as yz and s(5) as zx, the
+        ' order in which the ten-node tetrahedron hands over its strains and stresses.
+        calcJ3 = (s(0) - p) * ((s(1) - p) * (s(2) - p) - s(4) ^ 2) - s(3) * (s(3) * (s(2) - p) - s(4) * s(5)) + s(5) * (s(3) * (s(4)) - (s(1) - p) * (s(5)))
 
         Return calcJ3
 

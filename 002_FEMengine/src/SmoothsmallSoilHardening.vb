@@ -1687,7 +1687,7 @@ Public Class SmoothsmallSoilHardening
         Dim p As Double = (s(0) + s(1) + s(2)) / 3
         ' Determinant of the deviatoric stress. With s(4) = s(5) = 0 it equals (sxx - p)(syy -
         ' p)(szz - p) - sxy^2 (szz - p).
-        Return ((s(0) - p) * ((s(1) - p) * (s(2) - p) - (s(5) ^ 2))) - (s(3) * ((s(3) * (s(2) - p)) - (s(5) * s(4)))) + (s(4) * ((s(3) * s(5)) - ((s(1) - p) * s(4))))
+        Return ((s(0) - p) * ((s(1) - p) * (s(2) - p) - (s(4) ^ 2))) - (s(3) * ((s(3) * (s(2) - p)) - (s(4) * s(5)))) + (s(5) * ((s(3) * s(4)) - ((s(1) - p) * s(5))))
     End Function
     Function calcThetaCapital(ByRef thetaLode As Double) As Double
         ' For phi between 0 and 90 degrees, ksi_paper lies between 0 and 1, which keeps the Acos

@@ -39,6 +39,16 @@ Public Class SoilTestTests
         Assert.Equal(-234.641, rows(39)(1), 1)
     End Sub
 
+    ''' The smooth laws' third stress invariant (their Lode angle) reads the shears in the order the
+    ''' ten-node tetrahedron hands them over, xy, yz, zx: Sxx = -100 with Syz = 30 alone gives p = -33.333
+    ''' and det = -66.667 (33.333^2 - 30^2) = -14074.07 (read as xz it would be -104074.07).
+    <Fact>
+    Public Sub SmoothLawsThirdInvariantTakesTheTetrahedronsShearOrder()
+        Dim s() As Double = {-100.0, 0, 0, 0, 30, 0}
+        Assert.Equal(-14074.074, New SmoothSoilHardening(1, 20000, 20000, 60000, 0.5, 100, 0.3, 10, 0.5236, 0, 0.9, 0, 0, False).calcJ3(s), 3)
+        Assert.Equal(-14074.074, New SmoothsmallSoilHardening(1, 20000, 20000, 60000, 100000, 0.0002, 0.5, 100, 0.3, 10, 0.5236, 0, 0.9, 0, 0, False).calcJ3(s), 3)
+    End Sub
+
     ''' The window's DM04 triaxial example (Main.ExampleDM04): a drained triaxial test on loose sand from 100 kPa.
     ''' The deviator rises while the sample contracts, up to the critical state: q = M p (M = 1.25,
     ''' p = 100 + q/3) and the void ratio on the critical line ec = 0.934 - 0.019 (p/pat)^0.7.
