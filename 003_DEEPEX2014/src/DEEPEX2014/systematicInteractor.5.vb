@@ -298,7 +298,9 @@ loopContinue:
                 Dim unitweight As Double = Mysoils(SoilIndex).gt
                 unitweight = unitweight * DS.ProjectInfo.ConvG
                 ' The weight points down (wy < 0), as FEquadTriangle's mass and the gravity walls take it.
-                SoilElements.Add(New FEquadTriangle(i + 1, Nodes(n1).copyme(), Nodes(n2).copyme(), Nodes(n3).copyme(),
+                ' The id is the element's place in elements.txt (a triangle skipped above leaves no gap),
+                ' as the stages' element lines and the structural elements after the soil take it.
+                SoilElements.Add(New FEquadTriangle(SoilElements.Count + 1, Nodes(n1).copyme(), Nodes(n2).copyme(), Nodes(n3).copyme(),
                               Nodes(new4node).copyme(), Nodes(new5node).copyme(), Nodes(new6node).copyme(), Xcord, ycord, indx, 0, -unitweight, khorizontal, kvertical))
                 SoilElements(SoilElements.Count - 1).KoNC = Mysoils(SoilIndex).KoNC
             Catch ex As Exception
