@@ -93,4 +93,21 @@ Public Class FEM2DAnalysisTests
         Dim joint = IO.File.ReadAllLines(model & "/elements.txt").First(Function(l) l.StartsWith("ZeroThickInterface")).Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
         Assert.Equal(0.01, CDbl(joint(9)), 6)
     End Sub
+    <Fact>
+    Public Sub CustomLayerLinesWithTheirOCRUnsetGiveTheGreenfieldKoOfTheirSoil()
+        ' Two layer lines as the quay wall wizard draws them, their OCR left 0: fill from 0,
+        ' sand (KoNC 0.41, nOCR 0.5) below -5. The greenfield K0 stresses take Ko from the
+        ' boring built at x from the lines: 0.41 x 1 ^ 0.5 in the sand, not 0 x 0 ^ 0.5.
+        Dim P3 As New MOD_3D_Project.Project3D_Deep
+        P3.Soils.Add(New MODsoils.Soil)
+        P3.Soils.Add(New MODsoils.Soil With {.KoNC = 0.5, .nOCR = 0.5})
+        P3.Soils.Add(New MODsoils.Soil With {.KoNC = 0.41, .nOCR = 0.5})
+        Dim DS As New MOD_DesignSectionClass.DesignSection With {.UseCustomLineMode = True}
+        DS.Staging.Add(New MOD_StageHolders.StageHolder)
+        DS.Staging(0).S.Add(New MOD_StageClass.Stage With {.SurfaceL = {New ModMain.Dpoint With {.X = -50, .Y = 0}, New ModMain.Dpoint With {.X = 0, .Y = 0}}})
+        DS.LayerLines.Add(New ModBorings.SurfaceLine With {.Index = 1, .PT = {New ModMain.Dpoint With {.X = -50, .Y = 0}, New ModMain.Dpoint With {.X = 50, .Y = 0}}})
+        DS.LayerLines.Add(New ModBorings.SurfaceLine With {.Index = 2, .PT = {New ModMain.Dpoint With {.X = -50, .Y = -5}, New ModMain.Dpoint With {.X = 50, .Y = -5}}})
+        Assert.Equal(0.41, ModMain.LayerKo_At_XYZ(0, -10, -12, New MOD_BoringClass.Boring(False, False), DS, True, P3.Soils, P3), 9)
+        Assert.Equal(0.5, ModMain.LayerKo_At_XYZ(0, -10, -2, New MOD_BoringClass.Boring(False, False), DS, True, P3.Soils, P3), 9)
+    End Sub
 End Class

@@ -39,7 +39,8 @@ Namespace DEEPEX2014
                 'first layer is surface
                 EL(0) = DS.LayerLines(0).Y_Surface(X)
                 LI(0) = DS.LayerLines(0).ReturnMyIndex(DS.LayerLines(0), MyN)
-                ' An OCR below 1 is raised to 1 for the surface layer.
+                ' An OCR below 1 (a line's unset 0) is raised to 1 for every layer, so Ko = KoNC * OCR ^ nOCR
+                ' below is never 0.
                 OCR1(0) = Math.Max(DS.LayerLines(0).OCR, 1.0)
                 IndexLine1 = 0
                 'cycle all geologic layers until find appropriate value
@@ -47,7 +48,7 @@ Namespace DEEPEX2014
                     CheckLine = Y_Line(DS.LayerLines(j), X, Zinter)
                     If CheckLine = True Then
                         MyIndex1 = DS.LayerLines(j).ReturnMyIndex(DS.LayerLines(j), MyN)
-                        InsertMultizone(EL, LI, Zinter, MyIndex1, OCR1, DS.LayerLines(j).OCR)
+                        InsertMultizone(EL, LI, Zinter, MyIndex1, OCR1, Math.Max(DS.LayerLines(j).OCR, 1.0))
                     End If
                 Next j
                 nn = EL.GetUpperBound(0)
