@@ -14,6 +14,7 @@ Public Class TriangleQuadratic
     Dim Ngp(2, 5), dNx(2, 5), dNy(2, 5), wgp(2) As Double
     Dim Fi As DenseMatrix = DenseMatrix.Create(12, 1, 0), Fitemp As DenseMatrix = DenseMatrix.Create(12, 1, 0)
     Dim bx, by As Double
+    Dim traction As TriangleTraction, L12, L13, L23 As Double
     Dim psteady(5) As Double
     Dim Simp As StressState
     ' the points in ConstantValues' order, which part 003 also takes for the K0 stresses it
@@ -56,6 +57,9 @@ Public Class TriangleQuadratic
             Next
             wgp(g) = Math.Abs(det) / 6
         Next
+        L12 = Math.Sqrt((x(1) - x(0)) ^ 2 + (y(1) - y(0)) ^ 2)
+        L13 = Math.Sqrt((x(2) - x(0)) ^ 2 + (y(2) - y(0)) ^ 2)
+        L23 = Math.Sqrt((x(2) - x(1)) ^ 2 + (y(2) - y(1)) ^ 2)
     End Sub
 
     Private Function Bmat(g As Integer) As DenseMatrix
@@ -142,8 +146,16 @@ Public Class TriangleQuadratic
         Me.by = by
         hasBodyForce = True
     End Sub
+    ''' <summary>
+    ''' Edge tractions (e.g. part 003's water pressure on the soil surface), added to the body force.
+    ''' </summary>
+    Public Overrides Sub editTraction(ByRef traction As TriangleTraction)
+        Me.traction = traction
+        hasBodyForce = True
+    End Sub
     Public Overrides Sub clearBodyForcesandTractions()
         bx = 0 : by = 0
+        traction = Nothing
         hasBodyForce = False
     End Sub
     Public Overrides Function getBodyForce()
@@ -154,6 +166,11 @@ Public Class TriangleQuadratic
                 F(2 * i + 1, 0) += Ngp(g, i) * by * wgp(g)
             Next
         Next
+        If traction IsNot Nothing Then
+            For i = 0 To 11
+                F(i, 0) += traction.QuadAddContrib(i, L12, L13, L23)
+            Next
+        End If
         Return F
     End Function
     ''' <summary>
