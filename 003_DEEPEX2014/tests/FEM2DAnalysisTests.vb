@@ -110,4 +110,25 @@ Public Class FEM2DAnalysisTests
         Assert.Equal(0.41, ModMain.LayerKo_At_XYZ(0, -10, -12, New MOD_BoringClass.Boring(False, False), DS, True, P3.Soils, P3), 9)
         Assert.Equal(0.5, ModMain.LayerKo_At_XYZ(0, -10, -2, New MOD_BoringClass.Boring(False, False), DS, True, P3.Soils, P3), 9)
     End Sub
+    <Fact>
+    Public Sub CaissonsSeawardFaceTakesTheSeaOnceTheCaissonIsPlaced()
+        ' The stage surface runs over the caisson's top (2.5) and down its seaward face to the berm
+        ' (-12.5), a step drawn as two vertices at x = 10 as AddComplexGravitywallSurface draws it;
+        ' sea at 0, water 10 kN/m3. The wall triangle whose edge 1-3 lies on the face from -8 to -10
+        ' takes the sea's pressure, 80 kPa at node 1 and 100 kPa at node 3, pushing landward (-x).
+        Dim wall As New FEgravityWall(New Double() {0, 10, 10, 0, 0}, New Double() {-14, -14, 2.5, 2.5, -14}, 6, 24, 0, 6)
+        Dim n = Function(id As Integer, x As Double, y As Double) New FENode(id, x, y, 2)
+        wall.wallElements.Add(New FEquadTriangle(1, n(1, 10, -8), n(2, 9, -9), n(3, 10, -10), n(4, 9.5, -8.5), n(5, 9.5, -9.5), n(6, 10, -9), 9.7, -9, 6, 0, -24, 0, 0))
+        Dim surface As New FEsurfaces, sea As New FEsurfaces
+        For Each p In {(-50.0, 2.5), (0.0, 2.5), (10.0, 2.5), (10.0, -12.5), (50.0, -12.5)}
+            surface.addPoint(p.Item1, p.Item2, p.Item2)
+        Next
+        sea.addPoint(-50, 0, 0) : sea.addPoint(50, 0, 0)
+        Dim out As New IO.StringWriter
+        wall.recordHydrostaticSurfaceAbove(10, 1, sea, surface, out)
+        Dim t = out.ToString.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
+        Assert.StartsWith("Traction 1 ", out.ToString)
+        Assert.Equal(-80.0, CDbl(t(4)), 6)
+        Assert.Equal(-100.0, CDbl(t(5)), 6)
+    End Sub
 End Class

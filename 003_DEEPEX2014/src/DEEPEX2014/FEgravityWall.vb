@@ -1205,7 +1205,7 @@ Namespace DEEPEX2014
                                 Dim tx2 As Double = side * pb * Math.Cos(angle)
                                 Dim ty2 As Double = side * pb * Math.Sin(angle)
 
-                                If xa = wallElements(i).N1.x Then
+                                If xa = wallElements(i).N1.x And ya = wallElements(i).N1.y Then
                                     ' The y values fill the first six slots and the x values the
                                     ' last six; edge 1-2 takes positions 1-2 of each half. Because
                                     ' the ends were sorted by x, the pair is reversed when xa is
@@ -1258,7 +1258,7 @@ Namespace DEEPEX2014
                                 Dim tx2 As Double = side * pb * Math.Cos(angle)
                                 Dim ty2 As Double = side * pb * Math.Sin(angle)
 
-                                If xa = wallElements(i).N1.x Then
+                                If xa = wallElements(i).N1.x And ya = wallElements(i).N1.y Then
                                     ' Edge 1-3 takes positions 3-4 of each half.
                                     outputfile.WriteLine("Traction " & wallElements(i).eleId & " 0 0 " & ty1 & " " & ty2 & " 0 0  0 0 " & tx1 & " " & tx2 & " 0 0 ")
                                 Else
@@ -1308,7 +1308,7 @@ Namespace DEEPEX2014
                                 Dim tx2 As Double = side * pb * Math.Cos(angle)
                                 Dim ty2 As Double = side * pb * Math.Sin(angle)
 
-                                If xa = wallElements(i).N2.x Then
+                                If xa = wallElements(i).N2.x And ya = wallElements(i).N2.y Then
                                     ' Edge 2-3 takes positions 5-6 of each half.
                                     outputfile.WriteLine("Traction " & wallElements(i).eleId & " 0 0 0 0 " & ty1 & " " & ty2 & " 0 0 0 0 " & tx1 & " " & tx2)
                                 Else

@@ -108,6 +108,8 @@ Public Class FEsurfaces
                 Else
                     yi = yR(i + 1)
                 End If
+                ' A step drawn as two vertices at one x (a gravity wall's face): a point on it is on the surface.
+                If i + 2 < x.Count AndAlso x(i + 2) = xp Then yi = Math.Min(yi, yL(i + 2))
                 If Math.Round(yp, 4) >= Math.Round(yi, 4) Then Return True
                 Return False
 
