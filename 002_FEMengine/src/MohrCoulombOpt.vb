@@ -115,12 +115,13 @@ Public Class MohrCoulombOpt
             Dim ok As Boolean = ReturnToPlanes(st, Dp, New Integer(,) {{0, 2}}, s, Dpep)
             If Not ok OrElse s(1) > s(0) OrElse s(1) < s(2) Then
                 ReturnType = 2
-                If (st(0) - st(1)) < (st(1) - st(2)) Then
-                    ok = ReturnToPlanes(st, Dp, New Integer(,) {{0, 2}, {1, 2}}, s, Dpep)
-                Else
-                    ok = ReturnToPlanes(st, Dp, New Integer(,) {{0, 2}, {0, 1}}, s, Dpep)
-                End If
-                If Not ok OrElse s(0) < s(1) - 0.000001 OrElse s(1) < s(2) - 0.000001 Then
+                ' the edge nearer the trial stress first, then the other one, before the apex
+                Dim edges = If((st(0) - st(1)) < (st(1) - st(2)), {New Integer(,) {{0, 2}, {1, 2}}, New Integer(,) {{0, 2}, {0, 1}}}, {New Integer(,) {{0, 2}, {0, 1}}, New Integer(,) {{0, 2}, {1, 2}}})
+                For Each edge In edges
+                    ok = ReturnToPlanes(st, Dp, edge, s, Dpep) AndAlso s(0) >= s(1) - 0.000001 AndAlso s(1) >= s(2) - 0.000001
+                    If ok Then Exit For
+                Next
+                If Not ok Then
                     ReturnType = 3
                     Dim pa As Double = ApexStress()
                     s = {pa, pa, pa}

@@ -20,6 +20,20 @@ Public Class SoilTestTests
         Assert.Equal(rows(30)(2), rows(39)(2), 9)
     End Sub
 
+    ''' Mohr-Coulomb c = 0, phi = 32, psi = 5 (a sand as part 003 writes it): the trial stress (92, 16, -52)
+    ''' lies nearer the edge s2 = s3, yet its return lands on the edge s1 = s2, at (-0.1684, -0.1684, -0.5482)
+    ''' (on the surface: (s1 - s3) + (s1 + s3) sin(phi) = 0), not at the apex (0, 0, 0).
+    <Fact>
+    Public Sub MohrCoulombReturnTakesTheOtherEdgeBeforeTheApex()
+        Dim mc As New MohrCoulombOpt(1, 14370, 0.35, 0, 32 * Math.PI / 180, 5 * Math.PI / 180, 0)
+        mc.imposeStressState3D({92.0, 16, -52, 0, 0, 0})
+        Dim s(5) As Double
+        mc.CalculationSn3D({0.0, 0, 0, 0, 0, 0}, s)
+        Assert.Equal(-0.1684, s(0), 4)
+        Assert.Equal(-0.1684, s(1), 4)
+        Assert.Equal(-0.5482, s(2), 4)
+    End Sub
+
     ''' The hardening laws part 003 writes for hardening soils (E50ref 20000, Eurref 60000, m 0.5, pref 100,
     ''' nu 0.3, c = 10, phi = 30, psi = 0, Rf 0.9), drained triaxial from 100 kPa: the deviator hardens up
     ''' to the Mohr-Coulomb failure q = 200 + 34.641 = 234.641 (the Matsuoka-Nakai surface meets
