@@ -8,8 +8,12 @@ Imports DEEPEX2014
 ''' </summary>
 Public Class FEM2DAnalysisTests
 
-    <Fact>
-    Public Sub NewProjectsSectionIsAnalysedByTheEngineAndItsResultsReadBack()
+    ''' <summary>
+    ''' File > New's project (in metric units when metric, as the Units command converts it) with a
+    ''' second stage that digs the right side cut deep; the water stands at the cut, the wall is in
+    ''' from the first stage. setSoils sets the soils before the section is analysed with FEM.
+    ''' </summary>
+    Private Function AnalyseNewProjectWithACut(metric As Boolean, cut As Double, setSoils As Action) As MOD_DesignSectionClass.DesignSection
         ' The program's start: its folder (the development layout: the program in <folder>\bin),
         ' its temporary folders (redirected to a fresh folder by usertempfolder.txt), gmsh copied to
         ' the temporary GMSH folder, the unit conversions and default codes, then File > New's
@@ -42,28 +46,31 @@ Public Class FEM2DAnalysisTests
         il.Emit(Emit.OpCodes.Call, GetType(DeepMainElegant).GetMethod("CreateNewProject", BindingFlags.NonPublic Or BindingFlags.Instance))
         il.Emit(Emit.OpCodes.Ret)
         newProject.Invoke(Nothing, {main})
+        If metric Then
+            ' the report module's first use opens Report Manager, which looks for its strings beside the test runner
+            Dim closer = FormHandlersTests.CloseMessageBoxes()
+            Try
+                ModifyUnitsNew(0, 1, UnitConvert, True, Project3D.DesignSections, False, Project3D)
+            Finally
+                closer.Dispose()
+            End Try
+        End If
         Dim DS = Project3D.DesignSections(0)
         ' FEM chosen for the section, and what the calculation (DeepCalculator.CalculateALLnew) does
         ' to it before PerformFEM: the model bottom below the wall tip, the wall results, the walls
         ' active by stage, the support results, the wall's elevations and result arrays.
         DS.UseFE = True
-        ' A second stage, as the Add stage command makes it, digs the right side 20 ft down; the
-        ' water stands 20 ft down, the wall is in from the first stage. The soils: a stiff clay,
-        ' c = 200 psf (about 10 kPa), phi = 28. The cut's last substeps don't converge with the
-        ' Krylov solver alone: the stage's default combination tries them again with Newton.
-        For Each s In Project3D.Soils
-            s.c = 200
-            s.FR = 28
-        Next
+        ' A second stage, as the Add stage command makes it.
+        setSoils()
         DS.AddStage(Project3D, "")
         DS.Nstages = DS.GetNumberOfStages()
         For k = 0 To DS.Staging(0).S(1).SurfaceR.GetUpperBound(0)
-            DS.Staging(0).S(1).SurfaceR(k).Y = -20
+            DS.Staging(0).S(1).SurfaceR(k).Y = -cut
         Next
         For Each st In DS.Staging(0).S
             st.BaseWallIsActive = True
-            st.Water.Z = -20
-            st.Water.Zexc = -20
+            st.Water.Z = -cut
+            st.Water.Zexc = -cut
         Next
         DS.ExamineWallBottomAndModelDimensions(Project3D)
         DS.PassWallInstanceToResultsAllWalls(Project3D)
@@ -73,6 +80,50 @@ Public Class FEM2DAnalysisTests
         RedimensionWallParameters(DS.Staging(0).Wres, DS.GetNumberOfStages, DS, True, 0, 0, DS.Staging(0).MyWall, Project3D)
 
         DS.PerformFEM(0, DS, Project3D.Soils, Nothing)
+        Return DS
+    End Function
+
+    <Fact>
+    Public Sub TwoSandLayersInMetricAreAnalysedByTheEngineAndItsResultsReadBack()
+        ' Metric, a 6 m cut in two drained sands, c = 0: phi = 32 down to -5 m (the project's
+        ' boring), phi = 36 below (a second layer of the boring). Mohr-Coulomb points near the
+        ' surface and the wall return to the edges of the surface and to its apex.
+        Dim DS = AnalyseNewProjectWithACut(True, 6, Sub()
+                                                       For Each i In {1, 2}
+                                                           Dim sl = Project3D.Soils(i)
+                                                           sl.SoilType = MODsoils.SOIL_TYPE_SAND
+                                                           sl.IsUndrained = False
+                                                           sl.c = 0
+                                                           sl.FR = If(i = 1, 32, 36)
+                                                           sl.gt = Project3D.Soils(1).gt
+                                                           sl.gd = Project3D.Soils(1).gd
+                                                           sl.v = Project3D.Soils(1).v
+                                                           sl.E = Project3D.Soils(1).E * If(i = 1, 1, 1.5)
+                                                       Next
+                                                       Project3D.Borings(1).MyLayers.Add(New MOD_BoringClass.SoilLayer With {.EL = -5, .LayerIndx = 2, .OCR = 1})
+                                                   End Sub)
+        Assert.All(DS.Staging(0).S, Sub(s) Assert.True(s.FEM_IsCalculated AndAlso s.FEM_ResultsAvailable))
+        ' The wall (15.24 m, its results every 0.5 m) moves toward the cut, its top most, and bends
+        ' with the cut. By hand (Rankine, smooth wall, water at the cut, Ka 0.307 and 0.260, Kp 3.85
+        ' under the cut) the cantilever's largest moment at full passive is about 500 kNm/m; the
+        ' engine's is of that size.
+        Dim dx = DS.Staging(0).Wres.dx, M = DS.Staging(0).Wres.RES.M
+        Assert.True(dx(0, 1) > dx(20, 1) AndAlso dx(20, 1) > 0, "wall dx " & dx(0, 1) & " " & dx(20, 1))
+        Dim maxM = Function(stg As Integer) Enumerable.Range(0, M.GetLength(0)).Max(Function(k) Math.Abs(M(k, stg)))
+        Assert.True(maxM(0) < 1 AndAlso maxM(1) > 300 AndAlso maxM(1) < 600, "moments " & maxM(0) & " " & maxM(1))
+    End Sub
+
+    <Fact>
+    Public Sub NewProjectsSectionIsAnalysedByTheEngineAndItsResultsReadBack()
+        ' A 20 ft cut in a stiff clay, c = 200 psf (about 10 kPa), phi = 28. The cut's last
+        ' substeps don't converge with the Krylov solver alone: the stage's default combination
+        ' tries them again with Newton.
+        Dim DS = AnalyseNewProjectWithACut(False, 20, Sub()
+                                                          For Each s In Project3D.Soils
+                                                              s.c = 200
+                                                              s.FR = 28
+                                                          Next
+                                                      End Sub)
 
         ' The engine ends with -1 when every stage is solved: every stage of the wall is calculated
         ' with results.
