@@ -223,7 +223,8 @@ namespace Elegant.Ui
     public class NumericUpDown : WF.NumericUpDown, InputControlWithLabel
     {
         readonly EditorLabel side;
-        public NumericUpDown() { side = new EditorLabel(this); }
+        // The ribbon's boxes (surface and water elevations, below 0 in a cut) set no range of their own.
+        public NumericUpDown() { side = new EditorLabel(this); Minimum = -1000000; Maximum = 1000000; }
         public int TextEditorWidth { get => side.EditorWidth; set => side.EditorWidth = value; }
         public string LabelText { get => side.Text; set => side.Text = value; }
         protected override void SetBoundsCore(int x, int y, int width, int height, WF.BoundsSpecified specified)
