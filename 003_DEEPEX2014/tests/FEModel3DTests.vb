@@ -112,6 +112,40 @@ Public Class FEModel3DTests
     End Sub
 
     <Fact>
+    Public Sub ExcavationStageStressFileWithSwitchedOffElementsIsReadForTheWall()
+        ' An excavation stage's OUTstress: the engine writes "id deactivate" for an element
+        ' switched off (excavated soil, elements 5 and 6) and one line of forces per other element.
+        ' readResults' readStress leaves the switched-off rows zero and the wall's shells (elements
+        ' 1 to 4, M22 = 10 + 6x + 12y at the points) get their moments: 16 at the corner shell's
+        ' centroid, as in the test above.
+        Dim S = QuadTriangleSlab({True, True})
+        Dim gp As Double(,) = {{1 / 3, 1 / 3, 1 / 3}, {0.2, 0.6, 0.2}, {0.6, 0.2, 0.2}, {0.2, 0.2, 0.6}}
+        Dim L As New List(Of String)
+        For Each fe In S.slabElements.OrderBy(Function(e) e.eleId)
+            Dim v(32) As Double
+            For g = 0 To 3
+                v(8 * g + 4) = 10 + 6 * (gp(g, 0) * fe.N1.x + gp(g, 1) * fe.N2.x + gp(g, 2) * fe.N3.x) + 12 * (gp(g, 0) * fe.N1.y + gp(g, 1) * fe.N2.y + gp(g, 2) * fe.N3.y)
+            Next
+            L.Add(fe.eleId & " " & String.Join(" ", v.Select(Function(x) x.ToString("R", Globalization.CultureInfo.InvariantCulture))))
+        Next
+        L.Add("5 deactivate") : L.Add("6 deactivate")
+        Dim dir = ModMain.FEMsolutionsDirectory
+        ModMain.FEMsolutionsDirectory = IO.Path.Combine(IO.Path.GetTempPath(), "FEModel3D_OUTstress") & "/"
+        Try
+            IO.Directory.CreateDirectory(ModMain.FEMsolutionsDirectory & "FEM3D/results")
+            IO.File.WriteAllLines(ModMain.FEMsolutionsDirectory & "FEM3D/results/OUTstress2.txt", L)
+            Dim sys As New systematicFEMmodel3D(1.0, 1) With {.NumberofElements = 5}
+            Dim stresses(5, 33) As Double
+            sys.readStress(stresses, 1)
+            Assert.Equal(0.0, stresses(4, 1))
+            S.Import(stresses, 1)
+            Assert.Equal(16.0, S.getMyyslabValue(1, 1 / 3, 1 / 3), 9)
+        Finally
+            ModMain.FEMsolutionsDirectory = dir
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub SoilLayerBoxesGiveTheSoilOfAPointAndTheirTopAndBottom()
         ' Layers as InputHorizontalLayers makes them: matid 0 from -4 to 0, matid 1 from -10 to -4.
         ' getSoilId at depth 6 finds the second; getTopBottomForXY (used for the vertical stress)

@@ -326,6 +326,9 @@ Partial Class systematicFEMmodel3D
         ' Nothing and Split throw. A line with more than 34 tokens overflows the stresses array.
         For i As Integer = 1 To NumberofElements + 1
             dline = inreader.ReadLine().Split(New String() {" ", vbTab}, System.StringSplitOptions.RemoveEmptyEntries)
+            ' The engine writes "id deactivate" for an element switched off in the stage (an
+            ' excavated soil element): its row stays zero.
+            If dline(1) = "deactivate" Then Continue For
             For j = 0 To dline.GetUpperBound(0)
                 stresses(i - 1, j) = CDbl(dline(j))
             Next
