@@ -1701,8 +1701,8 @@ Partial Class DeepMainElegant
         Me.TOG_RESFEM_SOIL_SYY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_SYY", .Text = "RESFEM SOIL SYY", .Tag = 1}
         Me.TOG_RESFEM_SOIL_SZZ = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_SZZ", .Text = "RESFEM SOIL SZZ", .Tag = 2}
         Me.Separator169 = New Elegant.Ui.Separator() With {.Name = "Separator169"}
-        Me.TOG_RESFEM_SOIL_txx = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_txx", .Text = "RESFEM SOIL txx"}
-        Me.TOG_RESFEM_SOIL_TYY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_TYY", .Text = "RESFEM SOIL TYY"}
+        Me.TOG_RESFEM_SOIL_txx = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_txx", .Text = "RESFEM SOIL txx", .Tag = 3}
+        Me.TOG_RESFEM_SOIL_TYY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_TYY", .Text = "RESFEM SOIL TYY", .Tag = 4}
         Me.TOG_RESFEM_SOIL_TYZ = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_TYZ", .Text = "RESFEM SOIL TYZ", .Tag = 5}
         Me.Separator170 = New Elegant.Ui.Separator() With {.Name = "Separator170"}
         Me.TOG_RESFEM_SOIL_DX = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_DX", .Text = "RESFEM SOIL DX", .Tag = 6}
