@@ -343,6 +343,9 @@ Public Class FRM_3DFEM
         End Select
 
         GL.Enable(EnableCap.Texture2D)
+        ' The glyphs of the font atlas are drawn through its alpha.
+        GL.Enable(EnableCap.Blend)
+        GL.BlendFunc(BlendingFactorSrc.SrcAlpha, BlendingFactorDest.OneMinusSrcAlpha)
 
         Select Case renderPost
             Case True
@@ -355,6 +358,7 @@ Public Class FRM_3DFEM
         ' it with a 20 px margin.
         renderRotationButton(20, glcontrol1.Height - 100, 80)
         GL.Disable(EnableCap.Texture2D)
+        GL.Disable(EnableCap.Blend)
 
     End Sub
 

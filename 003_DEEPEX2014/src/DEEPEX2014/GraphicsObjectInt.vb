@@ -226,7 +226,13 @@ Public Class GraphicsObjectInt
                 drawGraphicsTexture(1)
                 drawWire()
             Case Else
-                If renderingStyle = 1 Then drawGraphicsLight()
+                ' A solid mesh with colour-bar positions (the soil results of the 3D FE view) takes its
+                ' colours from that view's colour-bar texture, 2 (colorbar2.png).
+                If texcoords IsNot Nothing Then
+                    drawGraphicsTexture(2)
+                ElseIf renderingStyle = 1 Then
+                    drawGraphicsLight()
+                End If
                 drawWire()
         End Select
     End Sub
