@@ -232,7 +232,9 @@ Public Class SmoothSoilHardening
 
         Dim qatrial As Double = calcQa((stot(0) + stot(1) + stot(2)) / 3)
         Dim thetav As Double
-        thetav = qtrial / qatrial
+        ' At the apex (qa = 0: zero stress with no cohesion) nothing is mobilised; 0/0 made the
+        ' dilatancy NaN, the return failed, and the point fell back to zero stress under any shear.
+        If qatrial <> 0 Then thetav = qtrial / qatrial
         Dim sin_psil As Double
         Dim sin_thetac As Double
         sin_psil = (sinphi - sinpsi) / (1.0 - sinphi * sinpsi)
@@ -432,7 +434,7 @@ Public Class SmoothSoilHardening
         ' make sure you get the correct index in words
         Dim z1 As Integer
         ' input procedure
-        z1 = 12 * z + 1
+        z1 = 16 * z + 1
         ' Values are read in the order getstressStrainState writes them. Each is also copied into
         ' its temp, so an update() without a new step keeps the restored state.
         For i = 0 To 5

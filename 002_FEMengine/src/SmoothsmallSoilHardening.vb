@@ -457,12 +457,12 @@ Public Class SmoothsmallSoilHardening
         Return s
     End Function
     ''' <summary>
-    ''' Reads the 16 values in the order written by getstressStrainState, starting at words(12*z +
+    ''' Reads the 16 values in the order written by getstressStrainState, starting at words(16*z +
     ''' 1). Each Temp field is set equal to its committed value, so a following update() keeps the
     ''' loaded state.
     ''' </summary>
     Public Overrides Sub overwritestressStrainState(ByRef words() As String, ByRef z As Integer)
-        Dim count As Integer = 12 * z + 1
+        Dim count As Integer = 16 * z + 1
         For i = 0 To 5
             etot(i) = CDbl(words(count))
             etotTemp(i) = etot(i)

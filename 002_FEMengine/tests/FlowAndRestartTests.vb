@@ -65,4 +65,28 @@ Public Class FlowAndRestartTests
         Dim tip() As String = File.ReadAllLines(Path.Combine(results, "OUTdisp1.txt"))(2).Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
         Assert.Equal(-10 * 2 ^ 3 / (3 * 200000000.0 * 0.0001), CDbl(tip(1)), 9)
     End Sub
+
+    ''' Going on from a saved stage reads a soil tetrahedron's four points back as they were saved:
+    ''' each point of the smooth Mohr-Coulomb law saves 16 values (6 strains, 6 stresses, gp, pc,
+    ''' excess pore pressure, pf). K0 stresses of 10, 20, 30 and 40 m depth: the point read back holds
+    ''' its own, not the fields of the point before it.
+    <Fact>
+    Public Sub SavedStateOfTetrahedronPointsIsReadBack()
+        Dim xyz(,) As Double = {{0, 0, 0}, {1, 0, 0}, {0, 1, 0}, {0, 0, 1}, {0.5, 0.5, 0}, {0, 0.5, 0.5}, {0.5, 0, 0}, {0, 0.5, 0}, {0, 0, 0.5}, {0.5, 0, 0.5}}
+        Dim N = Enumerable.Range(0, 10).Select(Function(i) New node2d(i + 1, xyz(i, 0), xyz(i, 1), xyz(i, 2), 3)).ToArray
+        Dim tet = Function() New TetrahedralQuad(1, N(0), N(1), N(2), N(3), N(4), N(5), N(6), N(7), N(8), N(9), New SmoothSoilHardening(1, 14370, 14370, 14370, 0, 95.8, 0.35, 0, Math.PI / 6, 5 * Math.PI / 180, 0.9, 0, 0, True), 0, 0, 0, 0)
+        Dim saved As TetrahedralQuad = tet()
+        Dim none = {0.0, 0.0, 0.0, 0.0}
+        saved.editImposedStress3D(New StressState3D(1, {-90.0, -180, -270, -360}, {-90.0, -180, -270, -360}, {-180.0, -360, -540, -720}, none, none, none))
+        saved.ImposeStressState(1)
+        Dim state As New StringWriter
+        saved.getStressStrainState(state, 0)
+        Dim restored As TetrahedralQuad = tet()
+        restored.overwriteStressStrainState(New StreamReader(New MemoryStream(Text.Encoding.UTF8.GetBytes(state.ToString))))
+        Dim before As New StringWriter, after As New StringWriter
+        saved.getStress(before, 0)
+        restored.getStress(after, 0)
+        Assert.Equal(before.ToString, after.ToString)
+        Assert.Contains(" -720 ", after.ToString)
+    End Sub
 End Class

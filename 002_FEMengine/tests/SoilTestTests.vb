@@ -49,6 +49,20 @@ Public Class SoilTestTests
         Assert.Equal(-14074.074, New SmoothsmallSoilHardening(1, 20000, 20000, 60000, 100000, 0.0002, 0.5, 100, 0.3, 10, 0.5236, 0, 0.9, 0, 0, False).calcJ3(s), 3)
     End Sub
 
+    ''' The smooth Mohr-Coulomb law part 003 writes for a sand (MohrCoulombSmoothOpt: E 14370, nu 0.35,
+    ''' c = 0, phi = 30, psi = 5), at rest at zero stress, the apex of its cone (soil near the ground
+    ''' surface): ex = -1e-4 with gxy = 2e-4 leaves the cone, and the stress returns to it at the trial's
+    ''' mean stress, p = K ev = 14370 / 0.9 x -1e-4 = -1.5967, q = sqrt(3) sin(phi) |p| = 1.3828 (Lode
+    ''' angle 0 at rest). It does not fall back to zero stress.
+    <Fact>
+    Public Sub SmoothMohrCoulombAtTheApexReturnsToTheCone()
+        Dim law As New SmoothSoilHardening(1, 14370, 14370, 14370, 0, 95.8, 0.35, 0, Math.PI / 6, 5 * Math.PI / 180, 0.9, 0, 0, True)
+        Dim s(5) As Double
+        law.CalculationSn3D({-0.0001, 0, 0, 0.0002, 0, 0}, s)
+        Assert.Equal(-1.5967, law.CalcP(s), 4)
+        Assert.Equal(1.3828, law.CalcQ(s), 4)
+    End Sub
+
     ''' The window's DM04 triaxial example (Main.ExampleDM04): a drained triaxial test on loose sand from 100 kPa.
     ''' The deviator rises while the sample contracts, up to the critical state: q = M p (M = 1.25,
     ''' p = 100 + q/3) and the void ratio on the critical line ec = 0.934 - 0.019 (p/pat)^0.7.
