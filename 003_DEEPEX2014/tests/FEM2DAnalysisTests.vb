@@ -182,4 +182,34 @@ Public Class FEM2DAnalysisTests
         Assert.Equal(-80.0, CDbl(t(4)), 6)
         Assert.Equal(-100.0, CDbl(t(5)), 6)
     End Sub
+
+    <Fact>
+    Public Sub AVerticalSoilFaceUnderWaterTakesItsPressuresAtItsOwnNodes()
+        ' A 2 m step of the stage surface at x = 10 (0 on the left, -2 on the right) under water at
+        ' +1 (10 kN/m3): the soil triangle's edge N1 (10, 0) - N2 (10, -2) on the step takes 10 kPa
+        ' at N1 and 30 kPa at N2, written in node order.
+        Dim DS As New DesignSection With {.UseCustomLineMode = True}
+        DS.Staging.Add(New StageHolder)
+        DS.Staging(0).S.Add(New Stage)
+        Dim codes = MOD_SoilCodes.SoilCodes, code As New MOD_SoilCodes.General_SoilCode
+        code.ResetCases(0)
+        MOD_SoilCodes.SoilCodes = {code}
+        Dim sys As systematicInteractor
+        Try
+            sys = New systematicInteractor(DS, New List(Of MODsoils.Soil), 0, -50.0, 50.0, -20.0, 0.0)
+        Finally
+            MOD_SoilCodes.SoilCodes = codes
+        End Try
+        Dim n = Function(id As Integer, x As Double, y As Double) New FENode(id, x, y, 2)
+        sys.SoilElements.Add(New FEquadTriangle(1, n(1, 10, 0), n(2, 10, -2), n(3, 9, -1), n(4, 10, -1), n(5, 9.5, -1.5), n(6, 9.5, -0.5), 9.7, -1, 1, 0, -20, 0, 0))
+        Dim surface As New FEsurfaces, water As New FEsurfaces
+        surface.addPoint(-50, 0, 0) : surface.addPoint(10, 0, -2) : surface.addPoint(50, -2, -2)
+        water.addPoint(-50, 1, 1) : water.addPoint(50, 1, 1)
+        Dim out As New IO.StringWriter
+        sys.recordhydrostaticsoilsurface(10, 0, water, surface, 0, out)
+        Dim t = out.ToString.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
+        Assert.StartsWith("Traction 1 ", out.ToString)
+        Assert.Equal(10.0, CDbl(t(2)), 6)
+        Assert.Equal(30.0, CDbl(t(3)), 6)
+    End Sub
 End Class

@@ -70,7 +70,7 @@ Partial Friend Class systematicInteractor
                 g1pY = Y1 * Math.Sin(angle)
                 g2pX = y2 * Math.Cos(angle)
                 g2pY = y2 * Math.Sin(angle)
-                If soilxi = SoilElements(soilid).N1.x Then
+                If soilxi = SoilElements(soilid).N1.x And soilyi = SoilElements(soilid).N1.y Then
                     ' Six Y values are followed by six X values, two per edge. This edge fills the
                     ' first pair, N1-N3 the second pair and N2-N3 the third.
                     outputfile.WriteLine("Traction " & "" & soilid + 1 & " " & g1pY & " " & g2pY & " 0 0 0 0 " & g1pX & " " & g2pX & " 0 0 0 0 ")
@@ -100,7 +100,7 @@ Partial Friend Class systematicInteractor
                     lambda = 1 - (xiwatertable - soilyi) / (xiwatertable - soilyi - (xfwatertable - soilyf))
                 End If
 
-                If soilxi = SoilElements(soilid).N1.x Then
+                If soilxi = SoilElements(soilid).N1.x And soilyi = SoilElements(soilid).N1.y Then
                     outputfile.WriteLine("Traction " & "" & soilid + 1 & " " & g1pY & " " & g2pY & " 0 0 0 0 " & g1pX & " " & g2pX & " 0 0 0 0 " & Y1 & " " & lambda & " 0 1 0 1 ")
                 Else
                     ' When the edge runs from N2 to N1, the wet range is mirrored as 1 - lambda to
@@ -124,7 +124,7 @@ Partial Friend Class systematicInteractor
                     ' 2) = 1/3.
                     lambda = -(xiwatertable - soilyi) / (-(xiwatertable - soilyi) + (xfwatertable - soilyf))
                 End If
-                If soilxi = SoilElements(soilid).N1.x Then
+                If soilxi = SoilElements(soilid).N1.x And soilyi = SoilElements(soilid).N1.y Then
                     outputfile.WriteLine("Traction " & "" & soilid + 1 & " " & g1pY & " " & g2pY & " 0 0 0 0 " & g1pX & " " & g2pX & " 0 0 0 0 " & lambda & " " & Y1 & " 0 1 0 1 ")
                 Else
                     outputfile.WriteLine("Traction " & "" & soilid + 1 & " " & g2pY & " " & g1pY & " 0 0 0 0 " & g2pX & " " & g1pX & " 0 0 0 0 " & 1 - Y1 & " " & 1 - lambda & " 0 1 0 1 ")
@@ -154,7 +154,7 @@ Partial Friend Class systematicInteractor
                 g1pY = Y1 * Math.Sin(angle)
                 g2pX = y2 * Math.Cos(angle)
                 g2pY = y2 * Math.Sin(angle)
-                If soilxi = SoilElements(soilid).N1.x Then
+                If soilxi = SoilElements(soilid).N1.x And soilyi = SoilElements(soilid).N1.y Then
                     outputfile.WriteLine("Traction " & "" & soilid + 1 & " " & 0 & " " & 0 & " " & g1pY & " " & g2pY & " 0 0  0 0 " & g1pX & " " & g2pX & " 0 0 ")
                 Else
                     outputfile.WriteLine("Traction " & "" & soilid + 1 & " " & 0 & " " & 0 & " " & g2pY & " " & g1pY & " 0 0  0 0 " & g2pX & " " & g1pX & " 0 0 ")
@@ -173,7 +173,7 @@ Partial Friend Class systematicInteractor
                 If soilyf = soilyi Then
                     lambda = 1 - (xiwatertable - soilyi) / (xiwatertable - soilyi - (xfwatertable - soilyf))
                 End If
-                If soilxi = SoilElements(soilid).N1.x Then
+                If soilxi = SoilElements(soilid).N1.x And soilyi = SoilElements(soilid).N1.y Then
                     outputfile.WriteLine("Traction " & "" & soilid + 1 & " " & 0 & " " & 0 & " " & g1pY & " " & g2pY & " 0 0 0 0 " & g1pX & " " & g2pX & " 0 0 0 1 " & Y1 & " " & lambda & " 0 1 ")
                 Else
                     outputfile.WriteLine("Traction " & "" & soilid + 1 & " " & 0 & " " & 0 & " " & g2pY & " " & g1pY & " 0 0 0 0 " & g2pX & " " & g1pX & " 0 0 0 1 " & 1 - lambda & " " & 1 - Y1 & " 0 1 ")
@@ -192,7 +192,7 @@ Partial Friend Class systematicInteractor
                 If soilyf = soilyi Then
                     lambda = -(xiwatertable - soilyi) / (-(xiwatertable - soilyi) + (xfwatertable - soilyf))
                 End If
-                If soilxi = SoilElements(soilid).N1.x Then
+                If soilxi = SoilElements(soilid).N1.x And soilyi = SoilElements(soilid).N1.y Then
                     outputfile.WriteLine("Traction " & "" & soilid + 1 & " " & 0 & " " & 0 & " " & g1pY & " " & g2pY & " 0 0 0 0 " & g1pX & " " & g2pX & " 0 0 0 1 " & lambda & " " & Y1 & " 0 1 ")
                 Else
                     outputfile.WriteLine("Traction " & "" & soilid + 1 & " " & 0 & " " & 0 & " " & g2pY & " " & g1pY & " 0 0 0 0 " & g2pX & " " & g1pX & " 0 0 0 1 " & 1 - Y1 & " " & 1 - lambda & " 0 1 ")
