@@ -293,6 +293,39 @@ Public Class FormHandlersTests
             End Sub, MOD_3D_Project.Project3D.BuildingDamageCostProfiles, MOD_3D_Project.Project3D.CounterNextBuildingDamageCostProfile)
     End Sub
 
+    ''' The FE soil material form of Soil Types (its FEM properties button) runs its drained triaxial test
+    ''' with part 002's engine and draws q - e1: Mohr-Coulomb, phi 30, c 1000 psf (1 ksf as written),
+    ''' from s3 = 10 ksf ends at the failure q = 2 (c cos phi + s3 sin phi) / (1 - sin phi) = 23.4641.
+    <Fact>
+    Public Sub SoilFormTriaxialTestRunsTheEngineAndDrawsItsCurve()
+        ParentDirectory = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..")) & "\"
+        IO.File.WriteAllText(ParentDirectory & "usertempfolder.txt", IO.Path.Combine(IO.Path.GetTempPath(), "FEMsoil" & Guid.NewGuid.ToString("N")))
+        Try
+            ExamineTemporaryFileDirectory()
+        Finally
+            IO.File.Delete(ParentDirectory & "usertempfolder.txt")
+        End Try
+        Dim soils = M(New SoilData(0, 1, False), "MySoils")
+        OpenDialog("FRM_femSoilMaterials",
+            Sub(f)
+                M(f, "CHK_useAutomaticModel").Checked = False
+                M(f, "CBX_modeltype").SelectedIndex = 0
+                For Each v In {"TXT_MC_E 1000", "TXT_MC_V 0.3", "TXT_MC_C 1000", "TXT_MC_PHI 30", "TXT_MC_PSI 0", "TXT_Triaxial_de1 0.001", "TXT_Triaxial_N 40"}
+                    M(f, v.Split(" "c)(0)).Text = v.Split(" "c)(1)
+                Next
+                ' letters for the confining pressure: the box goes back to 0
+                Dim pr = M(f, "TXT_Triaxial_Pr")
+                Enter(pr, "ten")
+                Assert.Equal("0", pr.Text)
+                pr.Text = "10"
+                Click(M(f, "Button1"))
+                Dim q As List(Of Double) = M(f, "Trixialresults").q
+                Assert.Equal(40, q.Count)
+                Assert.Equal(23.4641, q.Last, 3)
+                Assert.Equal(41, M(f, "CVP").GraphControl.GraphPane.CurveList(0).Points.Count)
+            End Sub, 1, soils, MOD_3D_Project.Project3D.DesignSections(0))
+    End Sub
+
     <Fact>
     Public Sub MousePressOnTheDrawingStartsAClickOrAPan()
         Dim f As New FormMainNew(0)
