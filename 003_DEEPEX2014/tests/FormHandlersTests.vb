@@ -309,6 +309,8 @@ Public Class FormHandlersTests
         OpenDialog("FRM_femSoilMaterials",
             Sub(f)
                 M(f, "CHK_useAutomaticModel").Checked = False
+                ' the cohesion box is in the soil's psf (written as ksf), the pressure in ksf
+                Assert.Equal({"psf", "ksf"}, {M(f, "LBL_FU1").Text, M(f, "LBL_FU6").Text})
                 M(f, "CBX_modeltype").SelectedIndex = 0
                 For Each v In {"TXT_MC_E 1000", "TXT_MC_V 0.3", "TXT_MC_C 1000", "TXT_MC_PHI 30", "TXT_MC_PSI 0", "TXT_Triaxial_de1 0.001", "TXT_Triaxial_N 40"}
                     M(f, v.Split(" "c)(0)).Text = v.Split(" "c)(1)

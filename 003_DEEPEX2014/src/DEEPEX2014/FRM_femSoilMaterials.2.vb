@@ -42,19 +42,23 @@ Partial Class FRM_femSoilMaterials
         Me.TAB_modelSelection.ItemSize = New Size(0, 1)
         Me.TAB_modelSelection.SizeMode = TabSizeMode.Fixed
     End Sub
+    ''' <summary>
+    ''' Cohesion and su are shown in the soils' own unit (UnitC: psf in US units), which the material
+    ''' lines scale by ConvC to the stress unit (UnitS) of the moduli and pressures.
+    ''' </summary>
     Private Sub UpdateUnits(ByRef MyI As ProjectInformation)
-        LBL_FU1.Text = MyI.UnitS
+        LBL_FU1.Text = MyI.UnitC
         LBL_FU2.Text = MyI.UnitS
-        LBL_FU3.Text = MyI.UnitS
+        LBL_FU3.Text = MyI.UnitC
         LBL_FU4.Text = MyI.UnitS
         LBL_FU5.Text = MyI.UnitS
         LBL_FU6.Text = MyI.UnitS
-        LBL_FU7.Text = MyI.UnitS
+        LBL_FU7.Text = MyI.UnitC
         LBL_FU8.Text = MyI.UnitS
         LBL_FU9.Text = MyI.UnitS
         LBL_FU10.Text = MyI.UnitS
         LBL_FU11.Text = MyI.UnitS
-        LBL_FU12.Text = MyI.UnitS
+        LBL_FU12.Text = MyI.UnitC
         LBL_FU13.Text = MyI.UnitS
         LBL_FU14.Text = MyI.UnitS
         LBL_FU15.Text = MyI.UnitS
@@ -62,25 +66,25 @@ Partial Class FRM_femSoilMaterials
         LBL_FU17.Text = MyI.UnitS
         LBL_FU18.Text = MyI.UnitS
         LBL_FU19.Text = MyI.UnitS
-        LBL_FU20.Text = MyI.UnitS
+        LBL_FU20.Text = MyI.UnitC
         LBL_FU21.Text = MyI.UnitS
-        LBL_FU22.Text = MyI.UnitS
+        LBL_FU22.Text = MyI.UnitC
         LBL_FU23.Text = MyI.UnitS
         LBL_FU24.Text = MyI.UnitS
         LBL_FU25.Text = MyI.UnitS
         LBL_FU26.Text = MyI.UnitS
-        LBL_FU27.Text = MyI.UnitS
+        LBL_FU27.Text = MyI.UnitC
         LBL_FU28.Text = MyI.UnitS
         LBL_FU29.Text = MyI.UnitS
         LBL_FU30.Text = MyI.UnitS
         LBL_FU31.Text = MyI.UnitS
-        LBL_FU32.Text = MyI.UnitS
-        LBL_FU33.Text = MyI.UnitS
-        LBL_FU34.Text = MyI.UnitS
-        LBL_FU35.Text = MyI.UnitS
-        LBL_FU36.Text = MyI.UnitS
-        LBL_FU37.Text = MyI.UnitS
-        LBL_FU38.Text = MyI.UnitS
+        LBL_FU32.Text = MyI.UnitC
+        LBL_FU33.Text = MyI.UnitC
+        LBL_FU34.Text = MyI.UnitC
+        LBL_FU35.Text = MyI.UnitC
+        LBL_FU36.Text = MyI.UnitC
+        LBL_FU37.Text = MyI.UnitC
+        LBL_FU38.Text = MyI.UnitC
         LAB_S1.Text = MyI.UnitS
     End Sub
     ''' <summary>
