@@ -183,9 +183,10 @@ Public Class GraphicsObjectInt
         GL.Disable(EnableCap.Lighting)
         DrawTriangles(False, 1.0F, False)
     End Sub
-    ''' <summary>The triangles lit with their normals.</summary>
+    ''' <summary>The triangles lit with their normals by light 0 (the views set up no light of their own).</summary>
     Public Sub drawGraphicsLight()
         GL.Enable(EnableCap.Lighting)
+        GL.Enable(EnableCap.Light0)
         GL.Enable(EnableCap.ColorMaterial)
         DrawTriangles(True, 1.0F, False)
         GL.Disable(EnableCap.Lighting)
