@@ -2181,9 +2181,16 @@ Partial Class DeepMainElegant
         Me.RibbonGroupPanel25.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnSoilTypes2, Me.RBTN_EditBoring2, Me.BTN_SoilChangeCommands, Me.RBTN_StatisticalSoilParam, Me.CHK_UseSoilBond, Me.SPL_BORING_SHOW})
         Me.RibbonGroupPanel32.Controls.AddRange(New System.Windows.Forms.Control() {Me.editEditWall1, Me.btnEditWall2B, Me.DropDown2, Me.BTN_STR_MatChange2, Me.MNU_UseRightWall, Me.TOG_NoWalls, Me.TOG_DrawBasementWall})
         Me.RibbonGroupPanel19.Controls.AddRange(New System.Windows.Forms.Control() {Me.RTXT_SurfaceEL_EL, Me.RTXT_SurfaceEL_Center, Me.RTXT_SurfaceEL_R, Me.Separator6, Me.RibbonDrop_SurfaceOptions, Me.Label2, Me.LAB_CenterEL, Me.Label8})
+        Me.RTXT_SurfaceEL_EL.DecimalPlaces = 3
+        Me.RTXT_SurfaceEL_Center.DecimalPlaces = 3
+        Me.RTXT_SurfaceEL_R.DecimalPlaces = 3
         Me.RibbonGroupPanel7.Controls.AddRange(New System.Windows.Forms.Control() {Me.RTXT_Water_Left, Me.RTXT_Water_Center, Me.RTXT_Water_Right, Me.RibbonDrop_WaterMode, Me.RibbonDrop_DrainedMode, Me.btnWater, Me.LAB_W_L, Me.LAB_W_C, Me.LAB_W_R, Me.Label1})
+        Me.RTXT_Water_Left.DecimalPlaces = 3
+        Me.RTXT_Water_Center.DecimalPlaces = 3
+        Me.RTXT_Water_Right.DecimalPlaces = 3
         Me.RibbonGroup22.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_ImportDXF, Me.BTN_CPT})
         Me.RibbonGroup16.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnAddStripSurcharge2, Me.btnAddSurfaceLineLoad, Me.btnAddWallSurcharge2, Me.btnAddWallLineLoad2, Me.btnDrawMoment2, Me.btnAddPrescribed2, Me.Separator75, Me.btnAddBuilding2, Me.btnDrawFooting2, Me.btnAdd3Dsurcharge, Me.Separator77, Me.SeparatorLoadAdvanced, Me.RBTN_ElasticLoadOoptions2, Me.DRP_Loads, Me.TOG_ADD_TRAIN_LOAD})
+        Me.DRP_Loads.Visible = False
         Me.RibbonGroup8.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnAddTieback3, Me.btnAddStrut3, Me.btnAddRaker2, Me.btnAddSlab2, Me.btnAddFixed2, Me.btnAddSpring2, Me.btnAddWalerSupport2, Me.btnAddHeelblock2, Me.btnDrawWalerBeam2, Me.Separator43})
         Me.RibbonGroup27.Controls.AddRange(New System.Windows.Forms.Control() {Me.DRP_Supports, Me.RDROP_AutoTB, Me.SPLT_TIEBACK_STR_MODE, Me.TOG_CNmethodStiffness, Me.TOG_SupportElements, Me.TOG_IGNORE_SUP_ELEMENTS})
         Me.RibbonGroupPanel16.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_Stage_Add, Me.DRP_STAGES_DEL, Me.btnToolExcavate2, Me.btnToolBackfill2, Me.Separator45})
@@ -2193,6 +2200,8 @@ Partial Class DeepMainElegant
         Me.RibbonGroupPanel17.Controls.AddRange(New System.Windows.Forms.Control() {Me.CBX_PileAnalysisProfile, Me.BTN_EditPileAnalysisProfile, Me.SPLT_BEARING_CAP, Me.TXT_FS_Shaft, Me.TXT_FS_Bearing})
         Me.RibbonGroupPanel_EQ1.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_UseSeismic})
         Me.RibbonGroupPanel_EQ2.Controls.AddRange(New System.Windows.Forms.Control() {Me.RTXT_EQ_Ax, Me.RTXT_EQ_Az})
+        Me.RTXT_EQ_Ax.DecimalPlaces = 3
+        Me.RTXT_EQ_Az.DecimalPlaces = 3
         Me.RibbonGroupPanel_EQ3.Controls.AddRange(New System.Windows.Forms.Control() {Me.DRP_EQ_Mode_TwoWalls, Me.TOG_EQ_ActiveCFS, Me.TOG_EQ_MO_TO_ROCK, Me.BTN_HighSeismicCriteria})
         Me.RibbonGroupPanel_EQ4.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label4, Me.Label7, Me.Label5, Me.Label6, Me.RibbonDrop_EQ_Method, Me.RibbonButton6, Me.CHK_EQ_FromHexc, Me.RTXT_EQ_B, Me.RBTN_EQ_PAR_Water, Me.RBTN_EQ_EditParatie})
         Me.RibbonGroupPanel_EQ5.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_FEM_Seismic_Mode})
@@ -2224,7 +2233,7 @@ Partial Class DeepMainElegant
         Me.RibbonGroup38.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_Results_ShowMinMax, Me.RBTN_Results_Envelope})
         Me.RibbonGroup2.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_Results_GlobalEnv, Me.RBTN_Results_STR, Me.RBTN_Results_WaterNet, Me.RBTN_Results_Wlineload, Me.RBTN_Results_Settlement, Me.BTN_ShowTransparent, Me.RBTN_Hoop_Force})
         Me.RibbonGroup3.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_RAT_COMB, Me.TOG_RAT_Moment, Me.TOG_RAT_Shear, Me.SPLT_Settlements})
-        Me.RibbonGroupDiagrams.Controls.AddRange(New System.Windows.Forms.Control() {Me.MNU_DIS_M_Gradient, Me.TOG_ShowGlobalAxes})
+        Me.RibbonGroupDiagrams.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_ShowGlobalAxes})
         Me.RibbonGroupFEM.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_FEM_Uwater, Me.TOG_FEM_WaterH, Me.TOG_FEM_SVT, Me.TOG_FEM_SVE, Me.TOG_FEM_MESH, Me.TOG_FEM_ShE, Me.TOG_FEM_SHEAR, Me.TOG_FEM_DX, Me.TOG_FEM_DZ, Me.TOG_FEM_Uexcess, Me.TOG_FE_DEFORMED_MESH, Me.TOG_FE_YIELD_POINTS, Me.DRP_FEM_Arrows, Me.DRP_FEM_q, Me.DRP_FEM_sprin, Me.DRP_FE_SHOW, Me.DRP_FE_SEC, Me.TOG_UTL_CONTOURS_NO})
         Me.Ribbon_Dynamic_PostProcess.Controls.AddRange(New System.Windows.Forms.Control() {Me.CBX_dynamicTimestepView, Me.BTN_dynamicShowAnalysis, Me.BTN_FEM_THoptions})
         Me.Group_UserGraphs.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_UserGraphs})
@@ -2232,6 +2241,7 @@ Partial Class DeepMainElegant
         Me.RibbonGroup62.Controls.AddRange(New System.Windows.Forms.Control() {Me.ToolBarButton45N, Me.ToolBarButton46N, Me.ToolBarButton47N, Me.ToolBarButton48N})
         Me.RibbonGroup63.Controls.AddRange(New System.Windows.Forms.Control() {Me.ToolBarButton45NN, Me.ToolBarButton46NN, Me.ToolBarButton47NN, Me.TLB_ShowAssumptions, Me.TLB_ShowKaKp, Me.RBTN_Show_CF, Me.RBTN_Show_Dim, Me.RBTN_Show_Assumptions, Me.RBTN_ShowXY})
         Me.RibbonGroup64.Controls.AddRange(New System.Windows.Forms.Control() {Me.TLSTR_TopView, Me.TLSTR_2Dplan, Me.TLSTR_3D, Me.RBTN_ZoomIn, Me.RBTN_ZoomOut, Me.RBTN_ZoomAll, Me.TOG_Zoom1to1})
+        Me.TLSTR_3D.Visible = False
         Me.RibbonGroup65.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label19, Me.CBX_DrawItemToGraphics, Me.btnAxesOn2, Me.RBTN_Snap})
         Me.RibbonGroup46.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_Print_Screen, Me.SPLT_Reports, Me.BTN_DXF, Me.BTN_DXF2})
         Me.RibbonGroup34W.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_REP_Print_Current, Me.BTN_REP_Print_AllDS, Me.BTN_REP_Print_DSreportALL, Me.BTN_REP_Print_DSreport, Me.BTN_REP_Print_QuickSummary, Me.BTN_REP_FullOptions, Me.BTN_REP_Options, Me.BTN_REP_PrintSummary})
@@ -2250,10 +2260,12 @@ Partial Class DeepMainElegant
         Me.Ribbon_SlopeCode.Controls.AddRange(New System.Windows.Forms.Control() {Me.LAB_SlopeCode, Me.CHK_UseSlopeCode, Me.Label12, Me.Separator7, Me.BTN_SelectSlopeCode})
         Me.RibbonGroup21.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_TableSoilNails, Me.Separator47, Me.BTN_RepositionNails, Me.btnAddNail, Me.btnAddNailGroup, Me.Separator48, Me.BTN_NailsActivate, Me.BTN_NailsDeactivate, Me.Separator49, Me.BTN_NailsErase})
         Me.Ribbon_SlopeCalculate.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_SlopeCalculate, Me.Separator52, Me.DROP_CF_Table, Me.NUM_ResultAxesZ})
+        Me.NUM_ResultAxesZ.DecimalPlaces = 3
         Me.RibbonGroup24.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLT_Trench, Me.BTN_AnalyzeTrench})
         Me.RibbonGroup25.Controls.AddRange(New System.Windows.Forms.Control() {Me.SplitButton1, Me.TOG_Draw_SoilReinforcement, Me.TOG_DrawSoilReinforcementGroup, Me.btnDrawSoilNailFace, Me.TogDrawSoilReinfOnWall, Me.TOG_TreatWallAsLagging, Me.BTN_DriveMSE})
         Me.RibbonGroupMSE.Controls.AddRange(New System.Windows.Forms.Control() {Me.Tog_AddMSE, Me.SPLT_MSE_Options})
         Me.RibbonGroup33MSE.Controls.AddRange(New System.Windows.Forms.Control() {Me.TXT_MSE_FS_GEO, Me.TXT_MSE_PHI_STR, Me.Separator161GR, Me.GRP_GRAV_ROT_FS, Me.DRP_MSE_Sliding, Me.DRP_MSE_BEARING, Me.TXT_ViewHeight})
+        Me.TXT_ViewHeight.DecimalPlaces = 2
         Me.RibbonGroup10.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_SensitivityAnalysisOptions})
         Me.RIB_sensitivityResults.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_FEM_PERFORM_C_PHI})
         Me.RibbonGroup12.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_runSensitivity, Me.CBX_Sens_Variable})
@@ -2321,7 +2333,8 @@ Partial Class DeepMainElegant
         Me.PopupMenu24.Items.AddRange(New System.Windows.Forms.Control() {Me.RBTM_STR_Standard_0, Me.RBTM_STR_Standard_1, Me.RBTM_STR_Standard_2, Me.RBTM_STR_Standard_3, Me.RBTM_STR_Standard_4, Me.RBTM_STR_Standard_5, Me.RBTM_STR_Standard_6, Me.RBTM_STR_Standard_1_CAN})
         Me.PopupMenu26.Items.AddRange(New System.Windows.Forms.Control() {Me.MNU_LegendOn, Me.MNU_LegendOff})
         Me.PopupMenu27.Items.AddRange(New System.Windows.Forms.Control() {Me.MNU_DIS_PRESS_Lines, Me.MNU_DIS_PRESS_LinesArrows, Me.MNU_DIS_PRESS_Fill_Arrows, Me.MNU_DIS_PRESS_Fill})
-        Me.PopupMenu28.Items.AddRange(New System.Windows.Forms.Control() {Me.MNU_DIS_LeftRight, Me.MNU_DIS_Left, Me.MNU_DIS_Right, Me.MNU_DIS_Over, Me.MNU_DIS_M_Lines, Me.MNU_DIS_M_Shade})
+        Me.PopupMenu25.Items.AddRange(New System.Windows.Forms.Control() {Me.MNU_DIS_LeftRight, Me.MNU_DIS_Left, Me.MNU_DIS_Right, Me.MNU_DIS_Over})
+        Me.PopupMenu28.Items.AddRange(New System.Windows.Forms.Control() {Me.MNU_DIS_M_Lines, Me.MNU_DIS_M_Shade, Me.MNU_DIS_M_Gradient})
         Me.PopupMenu37.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_customLayers, Me.BTN_ResetCustomLayers, Me.TOG_DrawCustomLayerLine, Me.RBTN_SlopeShowALL})
         Me.PopupMenu38.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_SlopeArrows, Me.TOG_SlopeShowNormal, Me.TOG_SlopeShowWater, Me.TOG_SlopeShowShear, Me.TOG_SlopeShowSelected, Me.TOG_SlopeShowSliceVals, Me.TOG_SlopeShowInterslice, Me.TOG_SlopeShowCoord, Me.TOG_SLOPE_CHAR_0, Me.TOG_SLOPE_CHAR_1, Me.TOG_SLOPE_CHAR_2, Me.TOG_SLOPE_CHAR_3, Me.TOG_SLOPE_CHAR_4, Me.TOG_SLOPE_CHAR_5})
         Me.PopupMenu33.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_SLP_ANAL_MP, Me.TOG_SLP_ANAL_SPENCER, Me.TOG_StoreIntermediateSurfaces, Me.Separator41, Me.TOG_SLP_ANAL_ORDINARY, Me.TOG_SLP_ANAL_BISHOP})
@@ -2431,6 +2444,8 @@ Partial Class DeepMainElegant
         Me.PopupMenu135.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_SCODES_GEN_CALTRANS_12b, Me.BTN_SCODES_GEN_CALTRANS_12_MOD_B, Me.BTN_CALTRANS_2019_8TH, Me.BTN_CALTRANS_2019_8TH_ABUTMENTS, Me.Separator190, Me.TOG_UseAxialFSgeotechForOpt, Me.TOG_FS_HYD_WalLEmbed, Me.BTN_FS_ROT_ADVANCED, Me.BTN_INCL_PASS_FITTED_FROM_OTHER_DS, Me.BTN_SCODES_GEN_CALTRANS_12, Me.BTN_SCODES_GEN_CALTRANS_12_MOD, Me.BTN_CALTRANS_SETTINGS})
         Me.PopupMenu137.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_CAP_PILE_R_NotVisib, Me.TOG_CAP_PILE_R_Total, Me.TOG_CAP_PILE_R_XY, Me.TOG_CAP_PILE_R_X, Me.TOG_CAP_PILE_R_Y, Me.TOG_CAP_PILE_R_LocalXY, Me.TOG_ShowPileXDirection, Me.TOG_CAP_PILE_R_Z, Me.BTN_EditStrutPressLevels3D, Me.BTN_ImportBoringsAI, Me.TOG_PILERES_LOCAL_REACT})
         Me.ApplicationMenuRightPanePopupMenu1.Items.AddRange(New System.Windows.Forms.Control() {Me.ButtonSaveAs_, Me.SaveAsVersion2007_, Me.SaveAsVersion2006_, Me.BTN_SaveAsVersion2012, Me.BTN_SaveAsVersion2011_1})
+        Me.BTN_SaveAsVersion2012.Tag = "12"
+        Me.BTN_SaveAsVersion2011_1.Tag = "11"
         Me.Panel21.Controls.AddRange(New System.Windows.Forms.Control() {Me.Panel9})
         Me.PopupMenu55.Items.AddRange(New System.Windows.Forms.Control() {Me.Separator67, Me.Separator68, Me.Separator69, Me.Separator70})
         Me.PopupMenu56.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_ADD_RAKER_PILE})
