@@ -169,7 +169,7 @@ Partial Module MOD_ProjectManagement
                     ' the Crew elements.
                     If N >= 0 Then ReDim c.Crews(N)
                 Case "Ncrews"
-                    ReadIntegerArrayFromXML(wn, c.Ncrews)
+                    ReadIntegerArrayFromXML(wns, c.Ncrews)
 
                 Case "Crew"
                     ' Crews are filled in document order, so the count of Crew elements must not
