@@ -73,8 +73,8 @@ Partial Module MOD_COST
                 Q_Cont = Q_Cont * C.Exc_PER
             End If
 
-            ' rescale the quantities for the SI unit system
-            If MyI.UnitSystem = UNITsystem.SI Then
+            ' rescale the quantities for English units (cubic feet to cubic yards)
+            If MyI.UnitSystem = UNITsystem.English Then
                 ' All six quantities take the same 1/27 factor, so a value of 54 becomes 2 and the
                 ' ratios between them do not change.
                 Dim CONV3 As Double = 1 / 27
