@@ -1323,6 +1323,7 @@ Jump1:
                             PointSelectX(2) = xClick
                             PointSelectY(2) = zClick
                             Try
+                                SkipKeyPressEvent = True
                                 MOD_DeepCommandCenter.DeepCommandCenter.AddNewSurfaceSurchargeWithForm(MOD_3D_Project.Project3D.DesignSections, d, PointSelectX(1), PointSelectY(1), PointSelectX(2), PointSelectY(2), 1, 0, S_i, True)
                             Catch ex2 As Exception
 
@@ -1414,6 +1415,7 @@ Jump1:
                             PointSelectX(2) = MOD_3D_Project.Project3D.DesignSections(d).Staging(nWINDEX).MyWall.X
                             PointSelectY(2) = Zcur
                             Try
+                                SkipKeyPressEvent = True
                                 MOD_DeepCommandCenter.DeepCommandCenter.AddNewWallSurchargeWithForm(MOD_3D_Project.Project3D.DesignSections, d, PointSelectX(1), PointSelectY(1), PointSelectX(2), PointSelectY(2), 0, 1, S_i, nWINDEX, True)
                             Catch ex2 As Exception
 
@@ -1522,6 +1524,7 @@ Jump1:
                                 If Not (MOD_3D_Project.Project3D.DesignSections(d).HeelBlocks Is Nothing) Then
                                     SupportIndex = MOD_HeelBlocks.DetectHeelBlocksPixel(MOD_3D_Project.Project3D.DesignSections(d), MouseCur.X, MouseCur.Y, IN_RIGHTEDGE)
                                 End If
+                                SkipKeyPressEvent = True
                                 MOD_DeepCommandCenter.DeepCommandCenter.AddNewTiebackWithForm(MOD_3D_Project.Project3D, MOD_3D_Project.Project3D.DesignSections(d).Supports, PointSelectX(1), PointSelectY(1), PointSelectX(2), PointSelectY(2), 20, MOD_3D_Project.Project3D.Tiebacks(0), d, SEL_i, -1, S_i, SupportIndex, MOD_3D_Project.Project3D.DesignSections(d), d, True)
                             Catch ex2 As Exception
                             End Try
@@ -1577,6 +1580,7 @@ Jump1:
                         PointSelectX(2) = Xcur
                         PointSelectY(2) = PointSelectY(1)
                         Try
+                            SkipKeyPressEvent = True
                             DeepCommandCenter.AddNewStrutWithForm(MOD_3D_Project.Project3D, MOD_3D_Project.Project3D.DesignSections(d).Supports, PointSelectX(1), PointSelectY(1), PointSelectX(2), PointSelectY(2), 20, MOD_3D_Project.Project3D.Struts(0), d, SEL_i, nWINDEX, S_i, MOD_3D_Project.Project3D.DesignSections(d), d, True)
                         Catch ex2 As Exception
 
@@ -1632,6 +1636,7 @@ Jump1:
                             PointSelectX(2) = Xcur
                             PointSelectY(2) = Zcur
                             Try
+                                SkipKeyPressEvent = True
                                 MOD_DeepCommandCenter.DeepCommandCenter.AddNewRakerWithForm(MOD_3D_Project.Project3D, MOD_3D_Project.Project3D.DesignSections(d).Supports, PointSelectX(1), PointSelectY(1), PointSelectX(2), PointSelectY(2), 20, MOD_3D_Project.Project3D.Struts(0), d, SEL_i, S_i, MOD_3D_Project.Project3D.DesignSections(d), -1, True)
                             Catch ex2 As Exception
                             End Try
@@ -1862,6 +1867,7 @@ Jump1:
                     End Try
 
                     Try
+                        SkipKeyPressEvent = True
                         Dim myInput As New FRM_Footing_OLD(0, b, MOD_3D_Project.Project3D.DesignSections(d).MyInfo.UnitSystem, S_i, False, -1, -1, -1, d, False)
                         MOD_3D_Project.Project3D.UpdateFootingsInModel()
                     Catch ex2 As Exception
@@ -1882,6 +1888,7 @@ Jump1:
                     Zcur = zClick
 
                     Try
+                        SkipKeyPressEvent = True
                         AddNewBuilding(Xcur, Degrees, d, MOD_3D_Project.Project3D)
                         DeepCommandManager.ResetAllCommand()
                         GoTo Jumps
