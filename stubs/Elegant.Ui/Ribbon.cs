@@ -39,7 +39,7 @@ namespace Elegant.Ui
         }
         public string Id { get; set; }
         public WF.TabPage CurrentTabPage { get => SelectedTab; set => SelectedTab = value; }
-        public ApplicationMenu ApplicationMenu { get => appMenu; set { appMenu = value; PlaceAppButton(); } }
+        public ApplicationMenu ApplicationMenu { get => appMenu; set { appMenu = value; if (value != null) value.Ribbon = this; PlaceAppButton(); } }
         protected override void OnParentChanged(EventArgs e) { base.OnParentChanged(e); PlaceAppButton(); }
         WF.Panel appBar;
         /// <summary>The application button ("File") stands on a bar of its own above the tabs, where no tab lies under it.</summary>
@@ -217,6 +217,8 @@ namespace Elegant.Ui
         public WF.Control RightPaneControl { get; set; }
         public event EventHandler ExitButtonClick;
         public event EventHandler OptionsButtonClick;
+        /// <summary>The ribbon that opens this menu; its form is closed on Exit.</summary>
+        internal Ribbon Ribbon;
         protected override WF.Control CreateContent()
         {
             var left = base.CreateContent();
@@ -225,7 +227,7 @@ namespace Elegant.Ui
             all.Controls.Add(left, 0, 0);
             if (RightPaneControl != null) { RightPaneControl.Parent?.Controls.Remove(RightPaneControl); if (RightPaneControl.Width < 200) RightPaneControl.Size = new Size(250, Math.Max(left.Height, 200)); all.Controls.Add(RightPaneControl, 1, 0); }
             var exit = new WF.Button { Text = "Exit", AutoSize = true, Anchor = WF.AnchorStyles.Right };
-            exit.Click += (s, e) => { Hide(); ExitButtonClick?.Invoke(this, EventArgs.Empty); };
+            exit.Click += (s, e) => { Hide(); ExitButtonClick?.Invoke(this, EventArgs.Empty); Ribbon?.FindForm()?.Close(); };
             all.Controls.Add(exit, 1, 1);
             all.Size = all.PreferredSize;
             return all;
