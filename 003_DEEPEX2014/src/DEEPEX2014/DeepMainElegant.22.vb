@@ -16,6 +16,17 @@ Partial Public Class DeepMainElegant
             RBTM_Analysis_FEM_LEM.Enabled = False
         End If
     End Sub
+    ''' <summary>
+    ''' Me_Invalidate runs on the program's own Invalidate calls, made after a change. The window
+    ''' never sets its Enabled; Mono's modal dialogs do (off as a question opens, on as it closes),
+    ''' and that refresh is not one of those calls: it would reset the ribbon's boxes from the stage
+    ''' before the handler that asked the question reads them.
+    ''' </summary>
+    Protected Overrides Sub OnEnabledChanged(e As EventArgs)
+        RemoveHandler Me.Invalidated, AddressOf Me_Invalidate
+        MyBase.OnEnabledChanged(e)
+        AddHandler Me.Invalidated, AddressOf Me_Invalidate
+    End Sub
     Private Sub Me_Invalidate(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Invalidated
 
         Dim TabFound As Boolean
