@@ -91,6 +91,19 @@ Module MainWindowRun
         Catch ex As Exception
             Console.WriteLine("DEFAULTPROJECT failed " & ex.ToString().Replace(vbLf, " "))
         End Try
+        ' its cost estimate (English units) as EstimateCost makes it, with "Cost Calc" ticked and
+        ' backfill at $15 material and $5 installation per CY: the last stage's backfill and total
+        Try
+            MOD_3D_Project.Project3D.DEEP_COST(0).C_EXC.B_M = 15
+            MOD_3D_Project.Project3D.DEEP_COST(0).C_EXC.B_L = 5
+            DS.Staging(0).S(0).UseCost = True
+            MOD_COST.COST_PerformAllCalculationsForDesignSection(DS, New TextBox, New TextBox, Nothing, MOD_3D_Project.Project3D.Soils, Nothing, MOD_3D_Project.Project3D)
+            Dim Last = DS.Staging(0).S(DS.GetNumberOfStages()).Cost_S
+            Console.WriteLine("DEFAULTCOST backfill={0} total={1}", Last.Vexc_BackT.ToString(Globalization.CultureInfo.InvariantCulture),
+                              Last.C_Total.ToString(Globalization.CultureInfo.InvariantCulture))
+        Catch ex As Exception
+            Console.WriteLine("DEFAULTCOST failed " & ex.ToString().Replace(vbLf, " "))
+        End Try
         ' The questions below (apply to all stages?) and on closing (save the project?) come in message
         ' boxes that run inside this tick: No is posted to the window's thread.
         Answer = New Threading.Timer(Sub() W.BeginInvoke(New Action(AddressOf AnswerSaveQuestion)), Nothing, 1000, 1000)

@@ -47,6 +47,12 @@ Public Class MainWindowTests
             Assert.True(D.ContainsKey("rtwall") AndAlso D("rtwall") = "True", Def)
             Assert.Equal(D("stages"), D("calculated"))
             Assert.True(CDbl(D("toefsrot")) > 0, Def)
+            ' its backfill, 12,963.75 cu ft per foot of wall, is costed in cubic yards: 480.14 CY at
+            ' $20, plus 5 + 15 + 20 % markups = $13,443.9
+            Dim Cost = Output.Result.Split({vbLf}, StringSplitOptions.None).First(Function(L) L.StartsWith("DEFAULTCOST")).Trim()
+            Dim C = Cost.Split(" "c).Skip(1).Where(Function(S) S.Contains("=")).ToDictionary(Function(S) S.Split("="c)(0), Function(S) Double.Parse(S.Split("="c)(1), Globalization.CultureInfo.InvariantCulture))
+            Assert.True(Math.Abs(C("backfill") - 12963.75 / 27) < 0.01, Cost)
+            Assert.True(Math.Abs(C("total") - 13443.9) < 0.1, Cost)
             ' a toggle and a button of shared handlers store the option their Tag names (K0 and Ka = 2;
             ' the US LRFD code mode's steel code ASCE7_22_3A = 36)
             Assert.Contains("TAGS supportmoments=2 steelcode=36", Output.Result)
