@@ -7,7 +7,9 @@ Partial Module MOD_RT_WALL
     ''' Global stability of an RT wall for stage MyN. Moments are taken about the toe (SetXcYc), or
     ''' about the toe at elevation BaseEL when OptUseBaseEL is set (block joints). The wall weight,
     ''' the soil, water, load, wave and flow actions on its faces (Calc_RT_Wall_M_F_Over, or the
-    ''' pier form), the supports of wall Windex, footings on the crown and tidal lag uplift are
+    ''' pier form; its base uplift already spans the two water levels of a tidal lag), the lateral
+    ''' pressures of surcharges and line loads on the wall, a seismic stage's earth and hydrodynamic
+    ''' pressures and inertia, the supports of wall Windex and footings on the crown are
     ''' summed into Mres, Mdr, N and the horizontal forces. From them come the base stresses, the
     ''' base shear, the overturning and sliding factors and, unless OptBlockJoint is set (a joint
     ''' between blocks does not bear on soil), the bearing capacity and its factor. Results go to
@@ -67,13 +69,36 @@ Partial Module MOD_RT_WALL
             Calc_RT_Wall_FootingsOnTop(MyN, P3.Footings, R, MyW, ST, DR_Side, Xc, Yc, MresFT, MdrFT, FXresFT, FXdrFT, FZdownFT, FZupFT, TempUserCode.S(SoilCase1).F_LP, P3)
         End If
 
-        'tidal lag uplift under the base
-        Dim Ftidal, Mtidal As Double
-        If ST.Water.IsTidal Then Ftidal = CALC_RT_WALL_TidalUpliftAndMoment(MyN, ST, R, DS, Xc, Mtidal)
+        'the wall's pressures are signed in x: positive drives where DR_Side <= 0 (side 1 stores them negated)
+        Dim SideSign As Integer = If(DR_Side > 0, -1, 1)
+
+        'surcharges and line loads behind the wall: their lateral pressures on the wall (QpresI/QpresJ)
+        Dim FXsur, MdrSur As Double
+        For i As Integer = 0 To Wres.Nd - 1
+            If OptUseBaseEL AndAlso Wres.RES.EL(i + 1) < BaseEL Then Exit For
+            Dim dZ As Double = Wres.RES.EL(i) - Wres.RES.EL(i + 1)
+            Dim Fq As Double = 0.5 * (Wres.QpresJ(i, MyN) + Wres.QpresI(i + 1, MyN)) * dZ
+            FXsur += SideSign * Fq
+            MdrSur += SideSign * Fq * (Wres.RES.EL(i) - Mod_Math.TrapezoidRight_Center(dZ, Wres.QpresJ(i, MyN), Wres.QpresI(i + 1, MyN)) - Yc)
+        Next
+
+        'seismic stage: the seismic earth and hydrodynamic pressures on the wall (EQI/EQJ), the wall's
+        'inertia and the vertical inertia of the soil and water it carries (the horizontal one is in
+        'the earth and hydrodynamic pressures)
+        Dim FXeq, MdrEQ, FXeqW, FYeqW, MdrEQW, FXeqS, FYeqS, MdrEQS As Double
+        If ST.EQ_Use Then
+            FXeq = SideSign * Calc_RT_wall_EQFX(MyN, Wres, Yc, MdrEQ, OptUseBaseEL, BaseEL)
+            MdrEQ *= SideSign
+            Calc_RT_Wall_EQ(ST, Xc, Yc, Wwall, XcW, YcW, DR_Side, ST.EQ_ax, ST.EQ_ay, FXeqW, FYeqW, MdrEQW)
+            Dim Msoil, XcS, YcS As Double
+            Calc_RT_Wall_RETmass(MyN, R, MyW, ST, Msoil, XcS, YcS, 0.5, P3)
+            Calc_RT_Wall_EQ(ST, Xc, Yc, Msoil, XcS, YcS, DR_Side, 0, ST.EQ_ay, FXeqS, FYeqS, MdrEQS)
+            FXeqW *= SideSign : MdrEQW *= SideSign : MdrEQS *= SideSign
+        End If
 
         Dim MresT As Double = Mres + MresW + MresSUP + MresFT
-        Dim MdrT As Double = Mdr + MdrSUP + MdrFT + Mtidal
-        Dim Nbase As Double = Nres + Wwall + NresSUP + FZdownFT - FZupFT - Ftidal
+        Dim MdrT As Double = Mdr + MdrSUP + MdrFT + MdrSur + MdrEQ + MdrEQW + MdrEQS
+        Dim Nbase As Double = Nres + Wwall + NresSUP + FZdownFT - FZupFT - FYeqW - FYeqS
 
         'base stresses
         Dim Xmin, Xmax, qMin, qMax As Double
@@ -84,13 +109,9 @@ Partial Module MOD_RT_WALL
         End If
 
         'sliding: passive resistance, base shear and supports against the driving forces
-        Dim BaseShear As Double
-        Try
-            BaseShear = Calc_RT_Wall_BaseShear(MyN, R, ST, True, MyW)
-        Catch ex As Exception
-        End Try
+        Dim BaseShear As Double = Calc_RT_Wall_BaseShear(MyN, R, ST, True, MyW)
         Dim FXresT As Double = FXres + BaseShear + FXresSUP + FXresFT
-        Dim FXdrT As Double = FXdr + FXdrSUP + FXdrFT
+        Dim FXdrT As Double = FXdr + FXdrSUP + FXdrFT + FXsur + FXeq + FXeqW
 
         Dim FSrot As Double = 100, FSpas As Double = 100, FSbear As Double = 100
         If MdrT > 0 Then FSrot = Math.Min(100, MresT / MdrT)
@@ -115,11 +136,11 @@ Partial Module MOD_RT_WALL
             Dim baseTilt As Double = RT_WAll_FindAverageBaseAngleRad(R, DR_Side)
             Dim BearXML As MyXML_Result = MyXML
             If BearXML Is Nothing Then BearXML = New MyXML_Result
-            Try
-                Qu = RT_Wall_BearingCapacity_qU(MyN, Xb, LBASE, Zbase, LookDIR, MyW, R, BetaDeg, True, False, ST, GWT, MySoils, MyB, TempUserCode, DS, MyU, False,
-                                                UseCustomLineMode, Beff, baseTilt, Wres, FXdrT, Nbase, MyScratch, P3, BearXML)
-            Catch ex As Exception
-            End Try
+            ' The load's inclination takes the horizontal force on the base: the driving force less
+            ' the resistance in front of the wall, of its supports and of footings.
+            Dim FXbase As Double = FXdrT - (FXresT - BaseShear)
+            Qu = RT_Wall_BearingCapacity_qU(MyN, Xb, LBASE, Zbase, LookDIR, MyW, R, BetaDeg, True, False, ST, GWT, MySoils, MyB, TempUserCode, DS, MyU, False,
+                                            UseCustomLineMode, Beff, baseTilt, Wres, FXbase, Nbase, MyScratch, P3, BearXML)
             If qMax > 0 Then FSbear = Math.Min(100, Qu / qMax)
             ST.FS_Bearing = FSbear
         End If
@@ -136,7 +157,7 @@ Partial Module MOD_RT_WALL
             SetRTval(.Wwall, MyN, Wwall)
             SetRTval(.Nres_Soil, MyN, Nres_Soil) : SetRTval(.Nres_water, MyN, Nres_Water)
             SetRTval(.Nres_Loads, MyN, Nres_Loads) : SetRTval(.Ndr_Loads, MyN, Ndr_Loads)
-            SetRTval(.Nres_SUP, MyN, NresSUP) : SetRTval(.Fuplift_water, MyN, FYwater_UP + Ftidal)
+            SetRTval(.Nres_SUP, MyN, NresSUP) : SetRTval(.Fuplift_water, MyN, FYwater_UP)
             SetRTval(.FY_SoilXY, MyN, FY_soilXY)
             SetRTval(.FZdown_FL, MyN, FZdownFT) : SetRTval(.FZup_FL, MyN, FZupFT)
             SetRTval(.Nbase, MyN, Nbase)
@@ -144,6 +165,9 @@ Partial Module MOD_RT_WALL
             SetRTval(.FXresKey, MyN, BaseShear) : SetRTval(.FXres, MyN, FXresT)
             SetRTval(.FXdr_SoilX, MyN, FXdrive_SoilX) : SetRTval(.FXdr_Water, MyN, FXdrive_Water) : SetRTval(.FXdr_SUP, MyN, FXdrSUP)
             SetRTval(.FxDR_FL, MyN, FXdrFT) : SetRTval(.FxDR, MyN, FXdrT)
+            SetRTval(.FXdr_EQbackface, MyN, FXeq) : SetRTval(.M_EQbackface, MyN, MdrEQ)
+            SetRTval(.FXdr_EQwall, MyN, FXeqW) : SetRTval(.FY_EQwall, MyN, FYeqW) : SetRTval(.M_EQwall, MyN, MdrEQW)
+            SetRTval(.FY_EQsoil, MyN, FYeqS) : SetRTval(.M_EQsoil, MyN, MdrEQS)
             SetRTval(.MresW, MyN, MresW) : SetRTval(.Mres_SoilY, MyN, Mres_SoilY) : SetRTval(.Mres_SoilXY, MyN, Mres_SoilXY)
             SetRTval(.Mres_LoadsX, MyN, Mres_LoadsX) : SetRTval(.Mres_LoadsY, MyN, Mres_LoadsY) : SetRTval(.Mres_FL, MyN, MresFT)
             SetRTval(.Mres_WaterX, MyN, Mres_WaterX) : SetRTval(.Mres_WaterY, MyN, Mres_WaterY)

@@ -188,8 +188,7 @@ Partial Module MOD_RT_WALL
         FX_DReq = W * KhTemp
         FY_EQ = W * Az
 
-        ' The moment is taken about the wall centroid (XcWall, YcWall), using the lever arms of
-        ' the mass centroid (Xc, Yc).
+        ' The moment is taken about (Xc, Yc) of the forces at the mass centroid (XcWall, YcWall).
         MDR_EQ = FX_DReq * (YcWall - Yc)
         MDR_EQ = MDR_EQ + FY_EQ * (Xc - XcWall)
     End Sub
