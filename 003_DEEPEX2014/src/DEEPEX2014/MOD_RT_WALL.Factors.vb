@@ -8,7 +8,7 @@ Partial Module MOD_RT_WALL
     ''' about the toe at elevation BaseEL when OptUseBaseEL is set (block joints). The wall weight,
     ''' the soil, water, load, wave and flow actions on its faces (Calc_RT_Wall_M_F_Over, or the
     ''' pier form; its base uplift already spans the two water levels of a tidal lag), the lateral
-    ''' pressures of surcharges and line loads on the wall, a seismic stage's earth and hydrodynamic
+    ''' pressures that surcharges and line loads behind the wall put on it, a seismic stage's earth and hydrodynamic
     ''' pressures and inertia, the supports of wall Windex and footings on the crown are
     ''' summed into Mres, Mdr, N and the horizontal forces. From them come the base stresses, the
     ''' base shear, the overturning and sliding factors and, unless OptBlockJoint is set (a joint
