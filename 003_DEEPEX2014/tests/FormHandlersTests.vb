@@ -342,4 +342,19 @@ Public Class FormHandlersTests
         Assert.True(CType(M(f, "MyTimer"), Timer).Enabled)
         f.Dispose()
     End Sub
+
+    <Fact>
+    Public Sub ClickOnTheDrawingGivesTheDrawingCommandItsPoint()
+        Dim f As New FormMainNew(0)
+        Dim LL = MOD_3D_Project.Project3D.DesignSections(0).LineLoads, n = LL.Count
+        GetType(FormMainNew).GetField("Xcur", BF).SetValue(f, -15.0)
+        GetType(FormMainNew).GetField("Zcur", BF).SetValue(f, 10.0)
+        ' AddSurfaceLineLoad pressed: one click behind the wall adds the load there and ends the command
+        DeepCommandManager.AddCommand(New DeepCommand("PushAddPointLoad", True))
+        GetType(Control).GetMethod("OnMouseDown", BF).Invoke(f, {New MouseEventArgs(MouseButtons.Left, 1, 40, 30, 0)})
+        Assert.Equal(n + 1, LL.Count)
+        Assert.Equal(-15.0, LL(n).X)
+        Assert.False(DeepCommandManager.IsActive("PushAddPointLoad"))
+        f.Dispose()
+    End Sub
 End Class

@@ -6,7 +6,8 @@ Partial Public Class FormMainNew
     ''' Starts a click or a drag. The middle button keeps the grabbed point for the pan in
     ''' Me_MouseRollerDrag. A left press picks the item under the cursor for Me_MouseMove and
     ''' Me_MouseUp: with PushSelect active the items they move (SEL_T 1 to 10), with no command
-    ''' active the surfaces, water and graphs they drag (SEL_T 7, 12 to 14, 20, 21). The press
+    ''' active the surfaces, water and graphs they drag (SEL_T 7, 12 to 14, 20, 21), with a drawing
+    ''' command active the point it places (a slope command's own, else the command line's). The press
     ''' point is kept in Object_X/Object_Z, PointSelectX(0)/PointSelectY(0) and PosInit, and the
     ''' press timer is started. DetectMouseIsOver then opens the editor on a double click and the
     ''' context menu on a right click. The Delete key calls this with Nothing or a left click at
@@ -134,6 +135,11 @@ Partial Public Class FormMainNew
                 ' sections follow.
                 If HandleSlopeMouseEvents(Project3D.DesignSections(DSpar), nStage, UpdateParentSlopeB) Then
                     If UpdateParentSlopeB Then MOD_DesignSections.ExamineAllLinks(DSpar, Project3D.DesignSections)
+                ElseIf DeepCommandManager.IsDrawButtonPushed() And Not DeepCommandManager.IsActive("PushSelect") Then
+                    ' Any other drawing command takes the clicked point as the command line takes
+                    ' a typed "x z" and Enter.
+                    MTXT_Command.Text = Xcur & " " & Zcur
+                    MTXT_COMMAND_KD(MTXT_Command, New KeyEventArgs(Keys.Enter))
                 End If
             End If
 
