@@ -251,6 +251,8 @@ Public Class FormHandlersTests
     Public Sub SurveyReadingsShowInTheImportGridUnderTheirHeaders()
         ' a survey file of two readings and a bad line, read by the import's own reader and shown
         ' in the form's grid, whose columns are looked up by the readings' member names
+        ' the import works on the open site (a project opened before closes it: MySite Nothing)
+        If MySite Is Nothing Then MySite = New Saite()
         Dim csv = IO.Path.GetTempFileName()
         IO.File.WriteAllLines(csv, {"TP1,Wall,2026-01-05,1000.5,2000.25,99.962", "bad line", "TP2,Wall,2026-01-05,1010,2000,99.9"})
         Dim shown As Boolean
