@@ -171,6 +171,17 @@ namespace Elegant.Ui
         public ControlImages LargeImages => large ?? (large = new ControlImages(ShowImage));
         public ControlImages SmallImages => small ?? (small = new ControlImages(ShowImage));
         void ShowImage() { var img = small?.Default ?? large?.Default; if (img != null) Image = img; }
+        // Mono's Label draws no text in a label lower than a line (the designer's labels are 13 px, a line of
+        // the default font 14 here): such a label's text is drawn here, clipped to the label.
+        protected override void OnPaint(WF.PaintEventArgs e)
+        {
+            base.OnPaint(e);
+            if (ClientSize.Height >= WF.TextRenderer.MeasureText("X", Font).Height) return;
+            int a = (int)TextAlign;
+            var f = (a & 0x444) != 0 ? WF.TextFormatFlags.Right : (a & 0x222) != 0 ? WF.TextFormatFlags.HorizontalCenter : WF.TextFormatFlags.Left;
+            f |= (a & 0x700) != 0 ? WF.TextFormatFlags.Bottom : (a & 0x070) != 0 ? WF.TextFormatFlags.VerticalCenter : WF.TextFormatFlags.Top;
+            WF.TextRenderer.DrawText(e.Graphics, Text, Font, ClientRectangle, Enabled ? ForeColor : SystemColors.GrayText, f | WF.TextFormatFlags.WordBreak);
+        }
     }
 
     public class Panel : WF.Panel, Control, System.ComponentModel.ISupportInitialize

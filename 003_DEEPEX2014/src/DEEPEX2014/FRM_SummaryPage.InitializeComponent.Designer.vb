@@ -1,5 +1,6 @@
 ' Generated from the declarations of the designer parts (Friend WithEvents X As T): each control is created,
-' named, captioned from its name and placed in the container declared before it. Handles clauses wire the events.
+' named, captioned from its name and placed in the container declared before it; the page toggles stand in the navigation bar, docked top, and
+' those the designer parts leave bare carry their page (index into tabPages) in Tag. Handles clauses wire the events.
 Namespace DEEPEX2014
 Partial Class FRM_SummaryPage
 
@@ -11,9 +12,7 @@ Partial Class FRM_SummaryPage
         InitializeComponentPart3()
         InitializeComponentPart4()
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(800, 600)
         Me.Name = "FRM_SummaryPage"
-        Me.Text = "FRM_SummaryPage"
         Me.ResumeLayout(False)
         Me.PerformLayout()
     End Sub
@@ -85,9 +84,9 @@ Partial Class FRM_SummaryPage
         Me.COL_FS_TipWedge = New System.Windows.Forms.DataGridViewTextBoxColumn() With {.Name = "COL_FS_TipWedge"}
         Me.Column35 = New System.Windows.Forms.DataGridViewTextBoxColumn() With {.Name = "Column35"}
         Me.FormFrameSkinner1 = New Elegant.Ui.FormFrameSkinner() With {.Form = Me}
-        Me.NavigationBar1 = New Elegant.Ui.NavigationBar() With {.Name = "NavigationBar1", .Location = New System.Drawing.Point(3, 3)}
-        Me.TOG_SUMMARY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SUMMARY", .Text = "SUMMARY", .Location = New System.Drawing.Point(3, 29)}
-        Me.ToggleButton2 = New Elegant.Ui.ToggleButton() With {.Name = "ToggleButton2", .Text = "gleButton2", .Location = New System.Drawing.Point(3, 55)}
+        Me.NavigationBar1 = New Elegant.Ui.NavigationBar() With {.Name = "NavigationBar1", .Dock = System.Windows.Forms.DockStyle.Fill}
+        Me.TOG_SUMMARY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SUMMARY", .Text = "SUMMARY", .Dock = System.Windows.Forms.DockStyle.Top, .Size = New System.Drawing.Size(149, 25), .RadioGroupName = "NavigationBarToggleButtons", .Tag = "0"}
+        Me.ToggleButton2 = New Elegant.Ui.ToggleButton() With {.Name = "ToggleButton2", .Text = "Wall Results", .Dock = System.Windows.Forms.DockStyle.Top, .Size = New System.Drawing.Size(149, 25), .RadioGroupName = "NavigationBarToggleButtons", .Tag = "2"}
         Me.DGV_ALL = New System.Windows.Forms.DataGridView() With {.Name = "DGV_ALL", .Location = New System.Drawing.Point(3, 81)}
         Me.Panel1 = New Elegant.Ui.Panel() With {.Name = "Panel1", .Location = New System.Drawing.Point(3, 107)}
         Me.Button1 = New Elegant.Ui.Button() With {.Name = "Button1", .Text = "Button1", .Location = New System.Drawing.Point(3, 3)}
@@ -96,7 +95,7 @@ Partial Class FRM_SummaryPage
         Me.COL_ST = New System.Windows.Forms.DataGridViewTextBoxColumn() With {.Name = "COL_ST"}
         Me.COL_WALL = New System.Windows.Forms.DataGridViewTextBoxColumn() With {.Name = "COL_WALL"}
         Me.COL_Index = New System.Windows.Forms.DataGridViewTextBoxColumn() With {.Name = "COL_Index"}
-        Me.TOG_Supports = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Supports", .Text = "Supports", .Location = New System.Drawing.Point(3, 29)}
+        Me.TOG_Supports = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Supports", .Text = "Supports", .Dock = System.Windows.Forms.DockStyle.Top, .Size = New System.Drawing.Size(149, 25), .RadioGroupName = "NavigationBarToggleButtons", .Tag = "1"}
         Me.DGV_Supports = New System.Windows.Forms.DataGridView() With {.Name = "DGV_Supports", .Location = New System.Drawing.Point(3, 55)}
         Me.DataGridViewTextBoxColumn1 = New System.Windows.Forms.DataGridViewTextBoxColumn() With {.Name = "DataGridViewTextBoxColumn1"}
         Me.DataGridViewTextBoxColumn2 = New System.Windows.Forms.DataGridViewTextBoxColumn() With {.Name = "DataGridViewTextBoxColumn2"}
@@ -111,27 +110,27 @@ Partial Class FRM_SummaryPage
         Me.DataGridViewTextBoxColumn10 = New System.Windows.Forms.DataGridViewTextBoxColumn() With {.Name = "DataGridViewTextBoxColumn10"}
         Me.DGV_WallVsStage = New System.Windows.Forms.DataGridView() With {.Name = "DGV_WallVsStage", .Location = New System.Drawing.Point(3, 107)}
         Me.DGV_SupportsVsStage = New System.Windows.Forms.DataGridView() With {.Name = "DGV_SupportsVsStage", .Location = New System.Drawing.Point(3, 133)}
-        Me.TOG_WallM = New Elegant.Ui.ToggleButton() With {.Name = "TOG_WallM", .Text = "WallM", .Location = New System.Drawing.Point(3, 159)}
-        Me.ToggleButton1 = New Elegant.Ui.ToggleButton() With {.Name = "ToggleButton1", .Text = "gleButton1", .Location = New System.Drawing.Point(3, 185)}
+        Me.TOG_WallM = New Elegant.Ui.ToggleButton() With {.Name = "TOG_WallM", .Text = "WallM", .Dock = System.Windows.Forms.DockStyle.Top, .Size = New System.Drawing.Size(149, 25), .RadioGroupName = "NavigationBarToggleButtons", .Tag = "3"}
+        Me.ToggleButton1 = New Elegant.Ui.ToggleButton() With {.Name = "ToggleButton1", .Text = "Support R vs Stage", .Dock = System.Windows.Forms.DockStyle.Top, .Size = New System.Drawing.Size(149, 25), .RadioGroupName = "NavigationBarToggleButtons", .Tag = "4"}
         Me.Panel2 = New Elegant.Ui.Panel() With {.Name = "Panel2", .Location = New System.Drawing.Point(3, 211)}
         Me.listDesignSections = New Elegant.Ui.ComboBox() With {.Name = "listDesignSections", .Location = New System.Drawing.Point(3, 3)}
         Me.Label1 = New Elegant.Ui.Label() With {.Name = "Label1", .Text = "Label1", .Location = New System.Drawing.Point(3, 29)}
         Me.DGV_SupportDS = New System.Windows.Forms.DataGridView() With {.Name = "DGV_SupportDS", .Location = New System.Drawing.Point(3, 55)}
-        Me.TOG_ToeFSvsStage = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ToeFSvsStage", .Text = "ToeFSvsStage", .Location = New System.Drawing.Point(3, 81)}
+        Me.TOG_ToeFSvsStage = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ToeFSvsStage", .Text = "ToeFSvsStage", .Dock = System.Windows.Forms.DockStyle.Top, .Size = New System.Drawing.Size(149, 25), .RadioGroupName = "NavigationBarToggleButtons", .Tag = "6"}
         Me.DGV_ToeFSvsStage = New System.Windows.Forms.DataGridView() With {.Name = "DGV_ToeFSvsStage", .Location = New System.Drawing.Point(3, 107)}
-        Me.TOG_SupportRvsStage = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SupportRvsStage", .Text = "SupportRvsStage", .Location = New System.Drawing.Point(3, 133)}
+        Me.TOG_SupportRvsStage = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SupportRvsStage", .Text = "SupportRvsStage", .Dock = System.Windows.Forms.DockStyle.Top, .Size = New System.Drawing.Size(149, 25), .RadioGroupName = "NavigationBarToggleButtons", .Tag = "5"}
         Me.DGV_SupportCheckVsStage = New System.Windows.Forms.DataGridView() With {.Name = "DGV_SupportCheckVsStage", .Location = New System.Drawing.Point(3, 159)}
-        Me.TOG_SupportCheckVsStageDS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SupportCheckVsStageDS", .Text = "SupportCheckVsStageDS", .Location = New System.Drawing.Point(3, 185)}
+        Me.TOG_SupportCheckVsStageDS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SupportCheckVsStageDS", .Text = "SupportCheckVsStageDS", .Dock = System.Windows.Forms.DockStyle.Top, .Size = New System.Drawing.Size(149, 25), .RadioGroupName = "NavigationBarToggleButtons", .Tag = "7"}
         Me.DGV_ToeFSResistDrive = New System.Windows.Forms.DataGridView() With {.Name = "DGV_ToeFSResistDrive", .Location = New System.Drawing.Point(3, 211)}
         Me.TOG_ToeFS_ResistDrive = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ToeFS_ResistDrive", .Text = "ToeFS ResistDrive", .Location = New System.Drawing.Point(3, 237)}
         Me.TOG_LaunchDiagrams = New Elegant.Ui.ToggleButton() With {.Name = "TOG_LaunchDiagrams", .Text = "LaunchDiagrams", .Location = New System.Drawing.Point(3, 263)}
         Me.Label2 = New Elegant.Ui.Label() With {.Name = "Label2", .Text = "Label2", .Location = New System.Drawing.Point(3, 289)}
         Me.listWalls = New Elegant.Ui.ComboBox() With {.Name = "listWalls", .Location = New System.Drawing.Point(3, 315)}
-        Me.TOG_wallV = New Elegant.Ui.ToggleButton() With {.Name = "TOG_wallV", .Text = "wallV", .Location = New System.Drawing.Point(3, 341)}
+        Me.TOG_wallV = New Elegant.Ui.ToggleButton() With {.Name = "TOG_wallV", .Text = "wallV", .Dock = System.Windows.Forms.DockStyle.Top, .Size = New System.Drawing.Size(149, 25), .RadioGroupName = "NavigationBarToggleButtons", .Tag = "9"}
         Me.DGV_Shear = New System.Windows.Forms.DataGridView() With {.Name = "DGV_Shear", .Location = New System.Drawing.Point(3, 367)}
         Me.Panel3 = New System.Windows.Forms.Panel() With {.Name = "Panel3", .Location = New System.Drawing.Point(3, 393)}
         Me.DGV_DSview = New System.Windows.Forms.DataGridView() With {.Name = "DGV_DSview", .Location = New System.Drawing.Point(3, 3)}
-        Me.TOG_SummaryDSview = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SummaryDSview", .Text = "SummaryDSview", .Location = New System.Drawing.Point(3, 29)}
+        Me.TOG_SummaryDSview = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SummaryDSview", .Text = "SummaryDSview", .Dock = System.Windows.Forms.DockStyle.Top, .Size = New System.Drawing.Size(149, 25), .RadioGroupName = "NavigationBarToggleButtons", .Tag = "10"}
         Me.COL_M = New System.Windows.Forms.DataGridViewTextBoxColumn() With {.Name = "COL_M"}
         Me.COL_V = New System.Windows.Forms.DataGridViewTextBoxColumn() With {.Name = "COL_V"}
         Me.COL_DX = New System.Windows.Forms.DataGridViewTextBoxColumn() With {.Name = "COL_DX"}
@@ -157,9 +156,9 @@ Partial Class FRM_SummaryPage
         Me.TAB_SummaryVsDS = New System.Windows.Forms.TabPage() With {.Name = "TAB_SummaryVsDS", .Text = "TAB SummaryVsDS"}
         Me.TAB_SummaryVsDSextended = New System.Windows.Forms.TabPage() With {.Name = "TAB_SummaryVsDSextended", .Text = "TAB SummaryVsDSextended"}
         Me.DGV_ExtendedSummary = New System.Windows.Forms.DataGridView() With {.Name = "DGV_ExtendedSummary", .Location = New System.Drawing.Point(3, 3)}
-        Me.TOG_SummaryExtendedDS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SummaryExtendedDS", .Text = "SummaryExtendedDS", .Location = New System.Drawing.Point(3, 29)}
-        Me.ToggleButton3 = New Elegant.Ui.ToggleButton() With {.Name = "ToggleButton3", .Text = "gleButton3", .Location = New System.Drawing.Point(3, 55)}
-        Me.ToggleButton4 = New Elegant.Ui.ToggleButton() With {.Name = "ToggleButton4", .Text = "gleButton4", .Location = New System.Drawing.Point(3, 81)}
+        Me.TOG_SummaryExtendedDS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SummaryExtendedDS", .Text = "SummaryExtendedDS", .Dock = System.Windows.Forms.DockStyle.Top, .Size = New System.Drawing.Size(149, 25), .RadioGroupName = "NavigationBarToggleButtons", .Tag = "11"}
+        Me.ToggleButton3 = New Elegant.Ui.ToggleButton() With {.Name = "ToggleButton3", .Text = "All Design Sections", .Dock = System.Windows.Forms.DockStyle.Top, .Size = New System.Drawing.Size(149, 25)}
+        Me.ToggleButton4 = New Elegant.Ui.ToggleButton() With {.Name = "ToggleButton4", .Text = "Current Design Section", .Dock = System.Windows.Forms.DockStyle.Top, .Size = New System.Drawing.Size(149, 25)}
         Me.COL_ToeMin = New System.Windows.Forms.DataGridViewTextBoxColumn() With {.Name = "COL_ToeMin"}
         Me.COL_ToeFSpas = New System.Windows.Forms.DataGridViewTextBoxColumn() With {.Name = "COL_ToeFSpas"}
         Me.COL_FSrot = New System.Windows.Forms.DataGridViewTextBoxColumn() With {.Name = "COL_FSrot"}
@@ -168,7 +167,7 @@ Partial Class FRM_SummaryPage
         Me.COL_FS5 = New System.Windows.Forms.DataGridViewTextBoxColumn() With {.Name = "COL_FS5"}
         Me.TAB_ExtendedOneDS = New System.Windows.Forms.TabPage() With {.Name = "TAB_ExtendedOneDS", .Text = "TAB ExtendedOneDS"}
         Me.DGV_ExtendedOneDS = New System.Windows.Forms.DataGridView() With {.Name = "DGV_ExtendedOneDS", .Location = New System.Drawing.Point(3, 3)}
-        Me.TOG_ExtendedOneDS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ExtendedOneDS", .Text = "ExtendedOneDS", .Location = New System.Drawing.Point(3, 29)}
+        Me.TOG_ExtendedOneDS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ExtendedOneDS", .Text = "ExtendedOneDS", .Dock = System.Windows.Forms.DockStyle.Top, .Size = New System.Drawing.Size(149, 25), .RadioGroupName = "NavigationBarToggleButtons", .Tag = "12"}
         Me.TAB_KaKpForDS = New System.Windows.Forms.TabPage() With {.Name = "TAB_KaKpForDS", .Text = "TAB KaKpForDS"}
         Me.TOG_KaKpDS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_KaKpDS", .Text = "KaKpDS", .Location = New System.Drawing.Point(3, 3)}
         Me.TOG_ShowWarnings = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ShowWarnings", .Text = "ShowWarnings", .Location = New System.Drawing.Point(3, 29)}
@@ -206,7 +205,7 @@ Partial Class FRM_SummaryPage
         Me.CK_Notes = New System.Windows.Forms.DataGridViewTextBoxColumn() With {.Name = "CK_Notes"}
         Me.TAB_SupportsEach = New System.Windows.Forms.TabPage() With {.Name = "TAB_SupportsEach", .Text = "TAB SupportsEach"}
         Me.DGV_SupportsEach = New System.Windows.Forms.DataGridView() With {.Name = "DGV_SupportsEach", .Location = New System.Drawing.Point(3, 3)}
-        Me.TOG_SupportRvsStageEach = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SupportRvsStageEach", .Text = "SupportRvsStageEach", .Location = New System.Drawing.Point(3, 29)}
+        Me.TOG_SupportRvsStageEach = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SupportRvsStageEach", .Text = "SupportRvsStageEach", .Dock = System.Windows.Forms.DockStyle.Top, .Size = New System.Drawing.Size(149, 25), .RadioGroupName = "NavigationBarToggleButtons", .Tag = "14"}
         Me.TOG_Reinforcement = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Reinforcement", .Text = "Reinforcement", .Location = New System.Drawing.Point(3, 55)}
         Me.TAB_Reinforcement = New System.Windows.Forms.TabPage() With {.Name = "TAB_Reinforcement", .Text = "TAB Reinforcement"}
         Me.DGV_Reinforcement = New System.Windows.Forms.DataGridView() With {.Name = "DGV_Reinforcement", .Location = New System.Drawing.Point(3, 3)}
@@ -284,7 +283,7 @@ Partial Class FRM_SummaryPage
         Me.TAB_SlopeOneDS = New System.Windows.Forms.TabPage() With {.Name = "TAB_SlopeOneDS", .Text = "TAB SlopeOneDS"}
         Me.DGR_SlopeOne = New System.Windows.Forms.DataGridView() With {.Name = "DGR_SlopeOne", .Location = New System.Drawing.Point(3, 3)}
         Me.Separator1 = New Elegant.Ui.Separator() With {.Name = "Separator1", .Location = New System.Drawing.Point(3, 29)}
-        Me.TOG_WaleBeamsOneDS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_WaleBeamsOneDS", .Text = "WaleBeamsOneDS", .Location = New System.Drawing.Point(3, 55)}
+        Me.TOG_WaleBeamsOneDS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_WaleBeamsOneDS", .Text = "WaleBeamsOneDS", .Dock = System.Windows.Forms.DockStyle.Top, .Size = New System.Drawing.Size(149, 25), .RadioGroupName = "NavigationBarToggleButtons"}
         Me.TAB_WaleBeamsOneDS = New System.Windows.Forms.TabPage() With {.Name = "TAB_WaleBeamsOneDS", .Text = "TAB WaleBeamsOneDS"}
         Me.DGV_WalesOneDS = New System.Windows.Forms.DataGridView() With {.Name = "DGV_WalesOneDS", .Location = New System.Drawing.Point(3, 3)}
         Me.TAB_SoilNailsOneDS = New System.Windows.Forms.TabPage() With {.Name = "TAB_SoilNailsOneDS", .Text = "TAB SoilNailsOneDS"}
@@ -331,11 +330,11 @@ Partial Class FRM_SummaryPage
         Me.TXT_MAXMIN_RLAGGING = New System.Windows.Forms.TextBox() With {.Name = "TXT_MAXMIN_RLAGGING", .Location = New System.Drawing.Point(3, 3)}
         Me.TAB_Buildings = New System.Windows.Forms.TabPage() With {.Name = "TAB_Buildings", .Text = "TAB Buildings"}
         Me.DGV_Buildings = New System.Windows.Forms.DataGridView() With {.Name = "DGV_Buildings", .Location = New System.Drawing.Point(3, 3)}
-        Me.TOG_BuildingSummary = New Elegant.Ui.ToggleButton() With {.Name = "TOG_BuildingSummary", .Text = "BuildingSummary", .Location = New System.Drawing.Point(3, 29)}
+        Me.TOG_BuildingSummary = New Elegant.Ui.ToggleButton() With {.Name = "TOG_BuildingSummary", .Text = "BuildingSummary", .Dock = System.Windows.Forms.DockStyle.Top, .Size = New System.Drawing.Size(149, 25), .RadioGroupName = "NavigationBarToggleButtons", .Tag = "25"}
         Me.TAB_TUNNELS_DS = New System.Windows.Forms.TabPage() With {.Name = "TAB_TUNNELS_DS", .Text = "TAB TUNNELS DS"}
         Me.DGV_TUNNEL_ALL_DS = New System.Windows.Forms.DataGridView() With {.Name = "DGV_TUNNEL_ALL_DS", .Location = New System.Drawing.Point(3, 3)}
-        Me.TOG_TUNNEL_ALL_DS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TUNNEL_ALL_DS", .Text = "TUNNEL ALL DS", .Location = New System.Drawing.Point(3, 29)}
-        Me.TOG_TUNNELS_DS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TUNNELS_DS", .Text = "TUNNELS DS", .Location = New System.Drawing.Point(3, 55)}
+        Me.TOG_TUNNEL_ALL_DS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TUNNEL_ALL_DS", .Text = "TUNNEL ALL DS", .Dock = System.Windows.Forms.DockStyle.Top, .Size = New System.Drawing.Size(149, 25), .RadioGroupName = "NavigationBarToggleButtons", .Tag = "26"}
+        Me.TOG_TUNNELS_DS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TUNNELS_DS", .Text = "TUNNELS DS", .Dock = System.Windows.Forms.DockStyle.Top, .Size = New System.Drawing.Size(149, 25), .RadioGroupName = "NavigationBarToggleButtons", .Tag = "27"}
         Me.TAB_TUNNEL_SINGLE_DS = New System.Windows.Forms.TabPage() With {.Name = "TAB_TUNNEL_SINGLE_DS", .Text = "TAB TUNNEL SINGLE DS"}
         Me.DGV_TUNNEL_DS = New System.Windows.Forms.DataGridView() With {.Name = "DGV_TUNNEL_DS", .Location = New System.Drawing.Point(3, 3)}
         Me.GroupBox2 = New System.Windows.Forms.GroupBox() With {.Name = "GroupBox2", .Text = "GroupBox2", .Location = New System.Drawing.Point(3, 29)}
@@ -346,24 +345,7 @@ Partial Class FRM_SummaryPage
         Me.DataGridViewTextBoxColumn21 = New System.Windows.Forms.DataGridViewTextBoxColumn() With {.Name = "DataGridViewTextBoxColumn21"}
         Me.DataGridViewTextBoxColumn17 = New System.Windows.Forms.DataGridViewTextBoxColumn() With {.Name = "DataGridViewTextBoxColumn17"}
         Me.COL_DZ = New System.Windows.Forms.DataGridViewTextBoxColumn() With {.Name = "COL_DZ"}
-        Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_SUMMARY, Me.ToggleButton2})
-        Me.Panel1.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_Supports, Me.TOG_WallM, Me.ToggleButton1})
-        Me.Panel2.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_ToeFSvsStage, Me.TOG_SupportRvsStage, Me.TOG_SupportCheckVsStageDS, Me.TOG_ToeFS_ResistDrive, Me.TOG_LaunchDiagrams, Me.TOG_wallV})
-        Me.Panel3.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_SummaryDSview})
-        Me.TAB_SummaryVsDSextended.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_SummaryExtendedDS, Me.ToggleButton3, Me.ToggleButton4})
-        Me.TAB_ExtendedOneDS.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_ExtendedOneDS})
-        Me.TAB_KaKpForDS.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_KaKpDS, Me.TOG_ShowWarnings})
-        Me.TAB_SupportsEach.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_SupportRvsStageEach, Me.TOG_Reinforcement})
-        Me.TAB_Reinforcement.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_Lagging})
-        Me.TAB_Lagging.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_Basal})
-        Me.TAB_Basal.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_Cracking})
-        Me.TAB_Cracking.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_RT_Wall})
-        Me.TAB_RTwall.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_SlopeOneDS})
-        Me.TAB_SlopeOneDS.Controls.AddRange(New System.Windows.Forms.Control() {Me.Separator1, Me.TOG_WaleBeamsOneDS})
-        Me.TAB_SoilNailsOneDS.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_SoilNailsOneDS})
-        Me.Tab_Cost_Dewatering.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_CostSummaryOneDS, Me.TOG_HeelBlock})
-        Me.TAB_Buildings.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_BuildingSummary})
-        Me.TAB_TUNNELS_DS.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_TUNNEL_ALL_DS, Me.TOG_TUNNELS_DS})
+        Me.NavigationBar1.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_SUMMARY, Me.ToggleButton2, Me.TOG_Supports, Me.TOG_WallM, Me.ToggleButton1, Me.TOG_ToeFSvsStage, Me.TOG_SupportRvsStage, Me.TOG_SupportCheckVsStageDS, Me.TOG_ToeFS_ResistDrive, Me.TOG_LaunchDiagrams, Me.TOG_wallV, Me.TOG_SummaryDSview, Me.TOG_SummaryExtendedDS, Me.ToggleButton3, Me.ToggleButton4, Me.TOG_ExtendedOneDS, Me.TOG_KaKpDS, Me.TOG_ShowWarnings, Me.TOG_SupportRvsStageEach, Me.TOG_Reinforcement, Me.TOG_Lagging, Me.TOG_Basal, Me.TOG_Cracking, Me.TOG_RT_Wall, Me.TOG_SlopeOneDS, Me.Separator1, Me.TOG_WaleBeamsOneDS, Me.TOG_SoilNailsOneDS, Me.TOG_CostSummaryOneDS, Me.TOG_HeelBlock, Me.TOG_BuildingSummary, Me.TOG_TUNNEL_ALL_DS, Me.TOG_TUNNELS_DS})
     End Sub
 
 End Class

@@ -69,6 +69,7 @@ Partial Class FRM_StartSettings
         Me.TOG_USA.Size = New System.Drawing.Size(74, 55)
         Me.TOG_USA.TabIndex = 0
         Me.TOG_USA.Tag = "USA"
+        Me.TOG_USA.Text = "USA"
         '
         'TOG_ITA
         '
@@ -81,6 +82,7 @@ Partial Class FRM_StartSettings
         Me.TOG_ITA.Size = New System.Drawing.Size(74, 55)
         Me.TOG_ITA.TabIndex = 1
         Me.TOG_ITA.Tag = "ITA"
+        Me.TOG_ITA.Text = "ITA"
         '
         'TOG_CAN
         '
@@ -93,6 +95,7 @@ Partial Class FRM_StartSettings
         Me.TOG_CAN.Size = New System.Drawing.Size(74, 55)
         Me.TOG_CAN.TabIndex = 2
         Me.TOG_CAN.Tag = "CAN"
+        Me.TOG_CAN.Text = "CAN"
         '
         'TOG_TR
         '
@@ -105,6 +108,7 @@ Partial Class FRM_StartSettings
         Me.TOG_TR.Size = New System.Drawing.Size(74, 55)
         Me.TOG_TR.TabIndex = 3
         Me.TOG_TR.Tag = "TRK"
+        Me.TOG_TR.Text = "TR"
         '
         'TOG_GR
         '
@@ -117,6 +121,7 @@ Partial Class FRM_StartSettings
         Me.TOG_GR.Size = New System.Drawing.Size(74, 55)
         Me.TOG_GR.TabIndex = 4
         Me.TOG_GR.Tag = "GRE"
+        Me.TOG_GR.Text = "GR"
         '
         'TOG_GBR
         '
@@ -129,6 +134,7 @@ Partial Class FRM_StartSettings
         Me.TOG_GBR.Size = New System.Drawing.Size(74, 55)
         Me.TOG_GBR.TabIndex = 5
         Me.TOG_GBR.Tag = "GBR"
+        Me.TOG_GBR.Text = "GBR"
         '
         'TOG_KR
         '
@@ -141,6 +147,7 @@ Partial Class FRM_StartSettings
         Me.TOG_KR.Size = New System.Drawing.Size(74, 55)
         Me.TOG_KR.TabIndex = 6
         Me.TOG_KR.Tag = "KOR"
+        Me.TOG_KR.Text = "KR"
         '
         'TOG_EC7
         '
@@ -153,6 +160,7 @@ Partial Class FRM_StartSettings
         Me.TOG_EC7.Size = New System.Drawing.Size(74, 55)
         Me.TOG_EC7.TabIndex = 7
         Me.TOG_EC7.Tag = "EC7"
+        Me.TOG_EC7.Text = "EC7"
         '
         'TOG_DE
         '
@@ -165,6 +173,7 @@ Partial Class FRM_StartSettings
         Me.TOG_DE.Size = New System.Drawing.Size(74, 55)
         Me.TOG_DE.TabIndex = 8
         Me.TOG_DE.Tag = "ITA"
+        Me.TOG_DE.Text = "DE"
         '
         'Panel1
         '
@@ -218,6 +227,7 @@ Partial Class FRM_StartSettings
         Me.TOG_SG.Size = New System.Drawing.Size(74, 55)
         Me.TOG_SG.TabIndex = 45
         Me.TOG_SG.Tag = "KOR"
+        Me.TOG_SG.Text = "SG"
         '
         'TOG_FR
         '
@@ -230,6 +240,7 @@ Partial Class FRM_StartSettings
         Me.TOG_FR.Size = New System.Drawing.Size(74, 55)
         Me.TOG_FR.TabIndex = 46
         Me.TOG_FR.Tag = "ITA"
+        Me.TOG_FR.Text = "FR"
         '
         'TOG_BS5950
         '
@@ -242,6 +253,7 @@ Partial Class FRM_StartSettings
         Me.TOG_BS5950.Size = New System.Drawing.Size(74, 55)
         Me.TOG_BS5950.TabIndex = 47
         Me.TOG_BS5950.Tag = "BS5950"
+        Me.TOG_BS5950.Text = "BS5950"
         '
         'TOG_AU
         '
@@ -254,6 +266,7 @@ Partial Class FRM_StartSettings
         Me.TOG_AU.Size = New System.Drawing.Size(74, 55)
         Me.TOG_AU.TabIndex = 48
         Me.TOG_AU.Tag = "AU"
+        Me.TOG_AU.Text = "AU"
         '
         'TOG_CN
         '
@@ -266,6 +279,7 @@ Partial Class FRM_StartSettings
         Me.TOG_CN.Size = New System.Drawing.Size(74, 55)
         Me.TOG_CN.TabIndex = 49
         Me.TOG_CN.Tag = "CN"
+        Me.TOG_CN.Text = "CN"
         '
         'CHK_UseNetFSrot
         '
