@@ -38,7 +38,8 @@ namespace Elegant.Ui
             var content = CreateContent();
             if (Font != null) content.Font = Font;
             drop = new WF.ToolStripDropDown { Padding = WF.Padding.Empty };
-            var host = new WF.ToolStripControlHost(content) { Margin = WF.Padding.Empty, Padding = WF.Padding.Empty, AutoSize = false, Size = content.Size };
+            // the host keeps the content's font (by default it gives it the drop-down's), in which its items were measured
+            var host = new WF.ToolStripControlHost(content) { Font = content.Font, Margin = WF.Padding.Empty, Padding = WF.Padding.Empty, AutoSize = false, Size = content.Size };
             drop.Items.Add(host);
             drop.Closed += (s, e) => OnClosed();
             location += PlacementOffset;
@@ -65,7 +66,8 @@ namespace Elegant.Ui
             foreach (var c in Items) { c.Margin = new WF.Padding(0); panel.Controls.Add(c); }
             panel.ResumeLayout(true);
             int w = Size.Width;
-            foreach (var c in Items) w = Math.Max(w, c.PreferredSize.Width);
+            // Mono gives a button that does not size itself its default size as preferred size: the caption is measured too
+            foreach (var c in Items) w = Math.Max(w, Math.Max(c.PreferredSize.Width, WF.TextRenderer.MeasureText(c.Text, c.Font).Width + c.Padding.Horizontal + 10));
             foreach (var c in Items) if (!(c is Separator)) c.Width = w; else { c.Width = w; c.Height = 6; }
             panel.PerformLayout();
             panel.Size = panel.PreferredSize;
@@ -125,6 +127,9 @@ namespace Elegant.Ui
             if (!e.Cancel) Popup?.Show(this);
         }
         protected override void OnClick(EventArgs e) { base.OnClick(e); OpenPopup(); }
+        // a drop-down as wide as its caption leaves room for its arrow beside it
+        public DropDown() { Padding = new WF.Padding(0, 0, ArrowRoom, 0); }
+        internal const int ArrowRoom = 12;
         protected override void OnPaint(WF.PaintEventArgs e)
         {
             base.OnPaint(e);
@@ -157,6 +162,7 @@ namespace Elegant.Ui
             if (onArrow && Popup != null) { onArrow = false; OpenPopup(); }
             else base.OnClick(e);
         }
+        public SplitButton() { Padding = new WF.Padding(0, 0, DropDown.ArrowRoom, 0); }
         protected override void OnPaint(WF.PaintEventArgs e)
         {
             base.OnPaint(e);
@@ -168,6 +174,8 @@ namespace Elegant.Ui
     public class ButtonGroup : WF.FlowLayoutPanel, Control
     {
         public ButtonGroup() { WrapContents = false; AutoSize = true; AutoSizeMode = WF.AutoSizeMode.GrowAndShrink; Margin = new WF.Padding(1); }
+        // its buttons are as wide as their captions, as those of a ribbon group
+        protected override void OnControlAdded(WF.ControlEventArgs e) { base.OnControlAdded(e); if (e.Control is WF.ButtonBase b) b.AutoSize = true; }
         public string Id { get; set; }
     }
 }

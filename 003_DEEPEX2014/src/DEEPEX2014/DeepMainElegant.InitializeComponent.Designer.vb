@@ -3,6 +3,8 @@
 ' buttons, drop-downs and boxes that the code shows, hides or enables with it; a drop-down's items are in its
 ' popup menu; tabs and groups are captioned by what they hold. Handles clauses wire the events.
 ' A control whose code writes its caption as Tag & value carries the caption from its name in Tag.
+' A control whose name says nothing (Button1, DropDown1, Label1, ...) is captioned by what its handler does or
+' what it labels; the unit and pile profile boxes are as wide as their longest item. One no code handles is not offered.
 Namespace DEEPEX2014
 Partial Class DeepMainElegant
 
@@ -54,10 +56,10 @@ Partial Class DeepMainElegant
         Me.RibbonGroup8 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup8", .Text = "Supports"}
         Me.RibbonGroup9 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup9", .Text = "Tests"}
         Me.RibbonGroup13 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup13", .Text = "Settings"}
-        Me.Label18 = New Elegant.Ui.Label() With {.Name = "Label18", .Text = "Label18"}
+        Me.Label18 = New Elegant.Ui.Label() With {.Name = "Label18", .Text = "Translation"}
         Me.btnSettings = New Elegant.Ui.Button() With {.Name = "btnSettings", .Text = "Settings"}
         Me.RBTN_Activate = New Elegant.Ui.Button() With {.Name = "RBTN_Activate", .Text = "Activate"}
-        Me.Button1 = New Elegant.Ui.Button() With {.Name = "Button1", .Text = "Button1"}
+        Me.Button1 = New Elegant.Ui.Button() With {.Name = "Button1", .Text = "Export Captions"}
         Me.RibbonGroupPanel7 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel7", .Text = "Groundwater"}
         Me.RibbonGroupPanel17 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel17", .Text = "Piles"}
         Me.RibbonGroup16 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup16", .Text = "Loads"}
@@ -71,12 +73,12 @@ Partial Class DeepMainElegant
         Me.RibbonGroupPanel_EQ2 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel_EQ2", .Text = "Seismic accelerations"}
         Me.RibbonGroupPanel_EQ3 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel_EQ3", .Text = "Seismic options"}
         Me.RibbonGroupPanel_EQ4 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel_EQ4", .Text = "Seismic method"}
-        Me.Label4 = New Elegant.Ui.Label() With {.Name = "Label4", .Text = "Label4"}
-        Me.Label7 = New Elegant.Ui.Label() With {.Name = "Label7", .Text = "Label7"}
-        Me.Label5 = New Elegant.Ui.Label() With {.Name = "Label5", .Text = "Label5"}
-        Me.Label6 = New Elegant.Ui.Label() With {.Name = "Label6", .Text = "Label6"}
+        Me.Label4 = New Elegant.Ui.Label() With {.Name = "Label4", .Text = "Method"}
+        Me.Label7 = New Elegant.Ui.Label() With {.Name = "Label7", .Text = "Effects"}
+        Me.Label5 = New Elegant.Ui.Label() With {.Name = "Label5", .Text = "Height"}
+        Me.Label6 = New Elegant.Ui.Label() With {.Name = "Label6", .Text = "B Factor"}
         Me.RibbonDrop_EQ_Method = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_EQ_Method", .Text = "EQ Method", .Tag = "EQ Method: "}
-        Me.RibbonButton6 = New Elegant.Ui.ToggleButton() With {.Name = "RibbonButton6", .Text = "RibbonButton6"}
+        Me.RibbonButton6 = New Elegant.Ui.ToggleButton() With {.Name = "RibbonButton6", .Text = "Seismic Effects"}
         Me.CHK_EQ_FromHexc = New Elegant.Ui.CheckBox() With {.Name = "CHK_EQ_FromHexc", .Text = "EQ FromHexc"}
         Me.RTXT_EQ_B = New Elegant.Ui.TextBox() With {.Name = "RTXT_EQ_B"}
         Me.RBTN_EQ_PAR_Water = New Elegant.Ui.DropDown() With {.Name = "RBTN_EQ_PAR_Water", .Text = "EQ PAR Water", .Tag = "EQ PAR Water: "}
@@ -174,14 +176,14 @@ Partial Class DeepMainElegant
         Me.btnSNAP = New Elegant.Ui.ToggleButton() With {.Name = "btnSNAP", .Text = "SNAP"}
         Me.btnSnapOption = New Elegant.Ui.Button() With {.Name = "btnSnapOption", .Text = "SnapOption"}
         Me.RibbonGroup62 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup62", .Text = "Tools"}
-        Me.ToolBarButton45N = New Elegant.Ui.Button() With {.Name = "ToolBarButton45N", .Text = "BarButton45N"}
-        Me.ToolBarButton46N = New Elegant.Ui.Button() With {.Name = "ToolBarButton46N", .Text = "BarButton46N"}
-        Me.ToolBarButton47N = New Elegant.Ui.ToggleButton() With {.Name = "ToolBarButton47N", .Text = "BarButton47N"}
-        Me.ToolBarButton48N = New Elegant.Ui.Button() With {.Name = "ToolBarButton48N", .Text = "BarButton48N"}
+        Me.ToolBarButton45N = New Elegant.Ui.Button() With {.Name = "ToolBarButton45N", .Text = "Zoom In"}
+        Me.ToolBarButton46N = New Elegant.Ui.Button() With {.Name = "ToolBarButton46N", .Text = "Zoom Out"}
+        Me.ToolBarButton47N = New Elegant.Ui.ToggleButton() With {.Name = "ToolBarButton47N", .Text = "Zoom Move"}
+        Me.ToolBarButton48N = New Elegant.Ui.Button() With {.Name = "ToolBarButton48N", .Text = "Zoom All"}
         Me.RibbonGroup63 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup63", .Text = "Show"}
-        Me.ToolBarButton45NN = New Elegant.Ui.ToggleButton() With {.Name = "ToolBarButton45NN", .Text = "BarButton45NN"}
-        Me.ToolBarButton46NN = New Elegant.Ui.ToggleButton() With {.Name = "ToolBarButton46NN", .Text = "BarButton46NN"}
-        Me.ToolBarButton47NN = New Elegant.Ui.ToggleButton() With {.Name = "ToolBarButton47NN", .Text = "BarButton47NN"}
+        Me.ToolBarButton45NN = New Elegant.Ui.ToggleButton() With {.Name = "ToolBarButton45NN", .Text = "Show Soil CF"}
+        Me.ToolBarButton46NN = New Elegant.Ui.ToggleButton() With {.Name = "ToolBarButton46NN", .Text = "Show XY"}
+        Me.ToolBarButton47NN = New Elegant.Ui.ToggleButton() With {.Name = "ToolBarButton47NN", .Text = "Show Dimensions"}
         Me.TLB_ShowAssumptions = New Elegant.Ui.ToggleButton() With {.Name = "TLB_ShowAssumptions", .Text = "TLB ShowAssumptions"}
         Me.TLB_ShowKaKp = New Elegant.Ui.ToggleButton() With {.Name = "TLB_ShowKaKp", .Text = "TLB ShowKaKp"}
         Me.RibbonGroup64 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup64", .Text = "View"}
@@ -189,7 +191,7 @@ Partial Class DeepMainElegant
         Me.TLSTR_2Dplan = New Elegant.Ui.Button() With {.Name = "TLSTR_2Dplan", .Text = "TLSTR 2Dplan"}
         Me.TLSTR_3D = New Elegant.Ui.Button() With {.Name = "TLSTR_3D", .Text = "TLSTR 3D"}
         Me.RibbonGroup65 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup65", .Text = "Draw to graphics"}
-        Me.Label19 = New Elegant.Ui.Label() With {.Name = "Label19", .Text = "Label19"}
+        Me.Label19 = New Elegant.Ui.Label() With {.Name = "Label19", .Text = "Item to Draw"}
         Me.CBX_DrawItemToGraphics = New Elegant.Ui.ComboBox() With {.Name = "CBX_DrawItemToGraphics"}
         Me.CBX_DrawItemToGraphics.Items.AddRange(New Object() {"Wall", "Supports", "Line loads", "Soil layers", "Surface point", "Surface line", "Boring section", "Groundwater", "Footing", "Surcharges"})
         Me.RibbonGroup66 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup66", .Text = "Cost"}
@@ -210,7 +212,7 @@ Partial Class DeepMainElegant
         Me.RTXT_Water_Center = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_Water_Center"}
         Me.RTXT_Water_Right = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_Water_Right"}
         Me.BTN_Stage_Add = New Elegant.Ui.Button() With {.Name = "BTN_Stage_Add", .Text = "Stage Add"}
-        Me.Label1 = New Elegant.Ui.Label() With {.Name = "Label1", .Text = "Label1"}
+        Me.Label1 = New Elegant.Ui.Label() With {.Name = "Label1", .Text = "Water EL"}
         Me.RibbonDrop_DrainedMode = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_DrainedMode", .Text = "DrainedMode", .Tag = "DrainedMode: "}
         Me._PanelMain = New System.Windows.Forms.Panel() With {.Name = "_PanelMain", .Dock = System.Windows.Forms.DockStyle.Fill}
         Me.SplitContainerMain = New System.Windows.Forms.SplitContainer() With {.Name = "SplitContainerMain", .Dock = System.Windows.Forms.DockStyle.Fill}
@@ -250,17 +252,17 @@ Partial Class DeepMainElegant
         Me.SplitContainerCenter = New System.Windows.Forms.SplitContainer() With {.Name = "SplitContainerCenter", .Dock = System.Windows.Forms.DockStyle.Fill}
         Me.TabControlDesignSection = New System.Windows.Forms.TabControl() With {.Name = "TabControlDesignSection", .Dock = System.Windows.Forms.DockStyle.Fill}
         Me.ApplicationMenu1 = New Elegant.Ui.ApplicationMenu()
-        Me.ButtonNew = New Elegant.Ui.Button() With {.Name = "ButtonNew", .Text = "ButtonNew"}
-        Me.ButtonOpen = New Elegant.Ui.Button() With {.Name = "ButtonOpen", .Text = "ButtonOpen"}
-        Me.ButtonSave = New Elegant.Ui.Button() With {.Name = "ButtonSave", .Text = "ButtonSave"}
-        Me.ButtonImport = New Elegant.Ui.Button() With {.Name = "ButtonImport", .Text = "ButtonImport"}
-        Me.ButtonPrint = New Elegant.Ui.Button() With {.Name = "ButtonPrint", .Text = "ButtonPrint"}
+        Me.ButtonNew = New Elegant.Ui.Button() With {.Name = "ButtonNew", .Text = "New"}
+        Me.ButtonOpen = New Elegant.Ui.Button() With {.Name = "ButtonOpen", .Text = "Open"}
+        Me.ButtonSave = New Elegant.Ui.Button() With {.Name = "ButtonSave", .Text = "Save"}
+        Me.ButtonImport = New Elegant.Ui.Button() With {.Name = "ButtonImport", .Text = "Import Paratie 7"}
+        Me.ButtonPrint = New Elegant.Ui.Button() With {.Name = "ButtonPrint", .Text = "ButtonPrint", .Visible = False}
         Me.Panel4 = New Elegant.Ui.Panel() With {.Name = "Panel4"}
         Me.ButtonGroup1 = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroup1"}
         Me.TabControl4 = New System.Windows.Forms.TabControl() With {.Name = "TabControl4", .Dock = System.Windows.Forms.DockStyle.Fill}
-        Me.TabPage15 = New System.Windows.Forms.TabPage() With {.Name = "TabPage15", .Text = "TabPage15"}
+        Me.TabPage15 = New System.Windows.Forms.TabPage() With {.Name = "TabPage15", .Text = "Analysis Log"}
         Me.TXT_Anal_PRG = New System.Windows.Forms.TextBox() With {.Name = "TXT_Anal_PRG", .Location = New System.Drawing.Point(3, 3)}
-        Me.TabPage16 = New System.Windows.Forms.TabPage() With {.Name = "TabPage16", .Text = "TabPage16"}
+        Me.TabPage16 = New System.Windows.Forms.TabPage() With {.Name = "TabPage16", .Text = "Messages"}
         Me.TXT_CalgMSG = New System.Windows.Forms.TextBox() With {.Name = "TXT_CalgMSG", .Location = New System.Drawing.Point(3, 3)}
         Me.RBTN_Show_CF = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Show_CF", .Text = "Show CF"}
         Me.RBTN_Show_Dim = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Show_Dim", .Text = "Show Dim"}
@@ -422,9 +424,9 @@ Partial Class DeepMainElegant
         Me.LAB_W_C = New Elegant.Ui.Label() With {.Name = "LAB_W_C", .Text = "W C"}
         Me.LAB_W_L = New Elegant.Ui.Label() With {.Name = "LAB_W_L", .Text = "W L"}
         Me.Panel8 = New Elegant.Ui.Panel() With {.Name = "Panel8"}
-        Me.Label2 = New Elegant.Ui.Label() With {.Name = "Label2", .Text = "Label2"}
+        Me.Label2 = New Elegant.Ui.Label() With {.Name = "Label2", .Text = "Left EL"}
         Me.LAB_CenterEL = New Elegant.Ui.Label() With {.Name = "LAB_CenterEL", .Text = "CenterEL"}
-        Me.Label8 = New Elegant.Ui.Label() With {.Name = "Label8", .Text = "Label8"}
+        Me.Label8 = New Elegant.Ui.Label() With {.Name = "Label8", .Text = "Right EL"}
         Me.RBTN_Results_Settlement = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Settlement", .Text = "Settlement"}
         Me.RibbonGroup1 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup1", .Text = "Display"}
         Me.RDROP_Legend = New Elegant.Ui.DropDown() With {.Name = "RDROP_Legend", .Text = "RDROP Legend"}
@@ -488,8 +490,8 @@ Partial Class DeepMainElegant
         Me.RecentFilesPopup = New Elegant.Ui.ApplicationMenuRightPanePopupMenu()
         Me.BTN_OpenHelpManual = New Elegant.Ui.Button() With {.Name = "BTN_OpenHelpManual", .Text = "OpenHelpManual"}
         Me.RibbonGroup14 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup14", .Text = "Comments"}
-        Me.Button2 = New Elegant.Ui.Button() With {.Name = "Button2", .Text = "Button2"}
-        Me.Button3 = New Elegant.Ui.Button() With {.Name = "Button3", .Text = "Button3"}
+        Me.Button2 = New Elegant.Ui.Button() With {.Name = "Button2", .Text = "About"}
+        Me.Button3 = New Elegant.Ui.Button() With {.Name = "Button3", .Text = "System Info", .Tag = "1"}
         Me.GROUP_Cracking = New Elegant.Ui.RibbonGroup() With {.Name = "GROUP_Cracking", .Text = "Cracking"}
         Me.CHK_UseLongTerm = New Elegant.Ui.CheckBox() With {.Name = "CHK_UseLongTerm", .Text = "UseLongTerm"}
         Me.TXT_CrackLongTerm = New Elegant.Ui.TextBox() With {.Name = "TXT_CrackLongTerm"}
@@ -570,7 +572,7 @@ Partial Class DeepMainElegant
         Me.BTN_SLP_SUR_CIRC_ACTW = New Elegant.Ui.Button() With {.Name = "BTN_SLP_SUR_CIRC_ACTW", .Text = "SLP SUR CIRC ACTW"}
         Me.BTN_SLP_SUR_CIRC_PASW = New Elegant.Ui.ToggleButton() With {.Name = "BTN_SLP_SUR_CIRC_PASW", .Text = "SLP SUR CIRC PASW"}
         Me.BTN_SLP_SUR_CIRC_ACTPASW = New Elegant.Ui.Button() With {.Name = "BTN_SLP_SUR_CIRC_ACTPASW", .Text = "SLP SUR CIRC ACTPASW"}
-        Me.Button6 = New Elegant.Ui.Button() With {.Name = "Button6", .Text = "Button6"}
+        Me.Button6 = New Elegant.Ui.Button() With {.Name = "Button6", .Text = "Button6", .Visible = False}
         Me.BTN_SLP_SUR_USER = New Elegant.Ui.Button() With {.Name = "BTN_SLP_SUR_USER", .Text = "SLP SUR USER"}
         Me.BTN_SLP_CENTER_PT = New Elegant.Ui.Button() With {.Name = "BTN_SLP_CENTER_PT", .Text = "SLP CENTER PT"}
         Me.Separator44 = New Elegant.Ui.Separator() With {.Name = "Separator44"}
@@ -588,7 +590,7 @@ Partial Class DeepMainElegant
         Me.LAB_SlopeCode = New Elegant.Ui.Label() With {.Name = "LAB_SlopeCode", .Text = "SlopeCode"}
         Me.ButtonGroup12 = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroup12"}
         Me.CHK_UseSlopeCode = New Elegant.Ui.CheckBox() With {.Name = "CHK_UseSlopeCode", .Text = "UseSlopeCode"}
-        Me.Label12 = New Elegant.Ui.Label() With {.Name = "Label12", .Text = "Label12"}
+        Me.Label12 = New Elegant.Ui.Label() With {.Name = "Label12", .Text = "Slope Code"}
         Me.Separator7 = New Elegant.Ui.Separator() With {.Name = "Separator7"}
         Me.BTN_SelectSlopeCode = New Elegant.Ui.Button() With {.Name = "BTN_SelectSlopeCode", .Text = "SelectSlopeCode"}
         Me.PopupMenu29 = New Elegant.Ui.PopupMenu()
@@ -618,7 +620,7 @@ Partial Class DeepMainElegant
         Me.PopupMenu40 = New Elegant.Ui.PopupMenu()
         Me.BTN_ImportGeologismiki = New Elegant.Ui.Button() With {.Name = "BTN_ImportGeologismiki", .Text = "ImportGeologismiki"}
         Me.BTN_ExtractCPTtoBorings = New Elegant.Ui.Button() With {.Name = "BTN_ExtractCPTtoBorings", .Text = "ExtractCPTtoBorings"}
-        Me.Button4 = New Elegant.Ui.Button() With {.Name = "Button4", .Text = "Button4"}
+        Me.Button4 = New Elegant.Ui.Button() With {.Name = "Button4", .Text = "CPT Logs"}
         Me.RibbonGroup23 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup23", .Text = "Save and open"}
         Me.DropSave = New Elegant.Ui.DropDown() With {.Name = "DropSave", .Text = "DropSave"}
         Me.PopupMenu41 = New Elegant.Ui.PopupMenu()
@@ -693,7 +695,7 @@ Partial Class DeepMainElegant
         Me.BTN_SaveAsVersion2011_1 = New Elegant.Ui.Button() With {.Name = "BTN_SaveAsVersion2011_1", .Text = "SaveAsVersion2011 1"}
         Me.RibbonTabPageMSE = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPageMSE", .Text = "MSE walls"}
         Me.RibbonGroup25 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup25", .Text = "Soil reinforcement"}
-        Me.SplitButton1 = New Elegant.Ui.SplitButton() With {.Name = "SplitButton1", .Text = "SplitButton1"}
+        Me.SplitButton1 = New Elegant.Ui.SplitButton() With {.Name = "SplitButton1", .Text = "Reinforcement Options"}
         Me.TOG_Draw_SoilReinforcement = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Draw_SoilReinforcement", .Text = "Draw SoilReinforcement"}
         Me.TOG_DrawSoilReinforcementGroup = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawSoilReinforcementGroup", .Text = "DrawSoilReinforcementGroup"}
         Me.btnDrawSoilNailFace = New Elegant.Ui.ToggleButton() With {.Name = "btnDrawSoilNailFace", .Text = "DrawSoilNailFace"}
@@ -829,7 +831,7 @@ Partial Class DeepMainElegant
         Me.btnSoilTypes2 = New Elegant.Ui.SplitButton() With {.Name = "btnSoilTypes2", .Text = "SoilTypes2"}
         Me.BTN_SoilChangeCommands = New Elegant.Ui.Button() With {.Name = "BTN_SoilChangeCommands", .Text = "SoilChangeCommands"}
         Me.Separator80 = New Elegant.Ui.Separator() With {.Name = "Separator80"}
-        Me.DropDown2 = New Elegant.Ui.DropDown() With {.Name = "DropDown2", .Text = "DropDown2"}
+        Me.DropDown2 = New Elegant.Ui.DropDown() With {.Name = "DropDown2", .Text = "Edit"}
         Me.PopupMenu61 = New Elegant.Ui.PopupMenu()
         Me.Separator83 = New Elegant.Ui.Separator() With {.Name = "Separator83"}
         Me.BTN_EditWall2 = New Elegant.Ui.Button() With {.Name = "BTN_EditWall2", .Text = "EditWall2"}
@@ -1115,7 +1117,7 @@ Partial Class DeepMainElegant
         Me.TOG_DrawTiedown = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawTiedown", .Text = "DrawTiedown"}
         Me.TOG_DrawPinColumn = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawPinColumn", .Text = "DrawPinColumn"}
         Me.TOG_DrawSlabElem = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawSlabElem", .Text = "DrawSlabElem"}
-        Me.ToggleButton1 = New Elegant.Ui.ToggleButton() With {.Name = "ToggleButton1", .Text = "gleButton1"}
+        Me.ToggleButton1 = New Elegant.Ui.ToggleButton() With {.Name = "ToggleButton1", .Text = "gleButton1", .Visible = False}
         Me.TOG_DrawPileElem = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawPileElem", .Text = "DrawPileElem"}
         Me.RTB_AutoITA_EQ = New Elegant.Ui.Button() With {.Name = "RTB_AutoITA_EQ", .Text = "RTB AutoITA EQ"}
         Me.TOG_CANT_CALTRANS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CANT_CALTRANS", .Text = "CANT CALTRANS"}
@@ -1431,9 +1433,9 @@ Partial Class DeepMainElegant
         Me.TOG_DRAW_UTILITY_QUICK = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_UTILITY_QUICK", .Text = "DRAW UTILITY QUICK"}
         Me.Separator139d = New Elegant.Ui.Separator() With {.Name = "Separator139d"}
         Me.TOG_SHOW_DXY_UTILITIES = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SHOW_DXY_UTILITIES", .Text = "SHOW DXY UTILITIES"}
-        Me.SplitButton2 = New Elegant.Ui.SplitButton() With {.Name = "SplitButton2", .Text = "SplitButton2"}
+        Me.SplitButton2 = New Elegant.Ui.SplitButton() With {.Name = "SplitButton2", .Text = "Tunnels"}
         Me.PopupMenu90 = New Elegant.Ui.PopupMenu()
-        Me.ToggleButton2 = New Elegant.Ui.ToggleButton() With {.Name = "ToggleButton2", .Text = "gleButton2"}
+        Me.ToggleButton2 = New Elegant.Ui.ToggleButton() With {.Name = "ToggleButton2", .Text = "gleButton2", .Visible = False}
         Me.TOG_UTL_CONTOURS_DZ = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UTL_CONTOURS_DZ", .Text = "UTL CONTOURS DZ", .Tag = LineResults3d.Contour_Settlement}
         Me.BTN_tunnelWizard = New Elegant.Ui.Button() With {.Name = "BTN_tunnelWizard", .Text = "tunnelWizard"}
         Me.CBX_SupportLevels = New Elegant.Ui.ComboBox() With {.Name = "CBX_SupportLevels"}
@@ -1692,7 +1694,7 @@ Partial Class DeepMainElegant
         Me.BTN_FEM3D_StageOpts = New Elegant.Ui.Button() With {.Name = "BTN_FEM3D_StageOpts", .Text = "FEM3D StageOpts"}
         Me.SPLT_RES_FEM3D_SOIL = New Elegant.Ui.SplitButton() With {.Name = "SPLT_RES_FEM3D_SOIL", .Text = "RES FEM3D SOIL"}
         Me.SPLT_RES_FEM3D_SUPPORTS = New Elegant.Ui.SplitButton() With {.Name = "SPLT_RES_FEM3D_SUPPORTS", .Text = "RES FEM3D SUPPORTS"}
-        Me.SplitButton3 = New Elegant.Ui.SplitButton() With {.Name = "SplitButton3", .Text = "SplitButton3"}
+        Me.SplitButton3 = New Elegant.Ui.SplitButton() With {.Name = "SplitButton3", .Text = "SplitButton3", .Visible = False}
         Me.SPLT_RES_FEM3D_WALLS = New Elegant.Ui.SplitButton() With {.Name = "SPLT_RES_FEM3D_WALLS", .Text = "RES FEM3D WALLS"}
         Me.PopupMenu113 = New Elegant.Ui.PopupMenu()
         Me.TOG_RESFEM_SOIL_NONE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_NONE", .Text = "RESFEM SOIL NONE", .Tag = -1}
@@ -1919,9 +1921,9 @@ Partial Class DeepMainElegant
         Me.ButtonGroupBEFStability = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroupBEFStability"}
         Me.SeparatorAnalysis = New Elegant.Ui.Separator() With {.Name = "SeparatorAnalysis"}
         Me.ButtonGroupMeshDeltaValue = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroupMeshDeltaValue"}
-        Me.DropDown1 = New Elegant.Ui.DropDown() With {.Name = "DropDown1", .Text = "DropDown1"}
+        Me.DropDown1 = New Elegant.Ui.DropDown() With {.Name = "DropDown1", .Text = "Save As"}
         Me.ApplicationMenuRightPanePopupMenu1 = New Elegant.Ui.ApplicationMenuRightPanePopupMenu()
-        Me.ButtonSaveAs_ = New Elegant.Ui.Button() With {.Name = "ButtonSaveAs_", .Text = "ButtonSaveAs"}
+        Me.ButtonSaveAs_ = New Elegant.Ui.Button() With {.Name = "ButtonSaveAs_", .Text = "Save As"}
         Me.SaveAsVersion2007_ = New Elegant.Ui.Button() With {.Name = "SaveAsVersion2007_", .Text = "SaveAsVersion2007"}
         Me.SaveAsVersion2006_ = New Elegant.Ui.Button() With {.Name = "SaveAsVersion2006_", .Text = "SaveAsVersion2006"}
         Me.ScreenTip1 = New Elegant.Ui.ScreenTip()
@@ -2033,7 +2035,7 @@ Partial Class DeepMainElegant
         Me.PANEL_LoadComb = New Elegant.Ui.Panel() With {.Name = "PANEL_LoadComb"}
         Me.CHK_UseLC = New Elegant.Ui.CheckBox() With {.Name = "CHK_UseLC", .Text = "UseLC"}
         Me.CBX_LoadCombs = New Elegant.Ui.ComboBox() With {.Name = "CBX_LoadCombs"}
-        Me.Label3 = New Elegant.Ui.Label() With {.Name = "Label3", .Text = "Label3"}
+        Me.Label3 = New Elegant.Ui.Label() With {.Name = "Label3", .Text = "Combination"}
         Me.PopupMenu31 = New Elegant.Ui.PopupMenu()
         Me.BTN_ShowLoadCombinations = New Elegant.Ui.Button() With {.Name = "BTN_ShowLoadCombinations", .Text = "ShowLoadCombinations"}
         Me.Separator23 = New Elegant.Ui.Separator() With {.Name = "Separator23"}
@@ -2173,6 +2175,7 @@ Partial Class DeepMainElegant
         Me.RibbonTabPage6.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup13, Me.RibbonGroup7, Me.RibbonGroup23, Me.RibbonGroup15, Me.RibbonGroup14})
         Me.RibbonTabPage2.Controls.AddRange(New System.Windows.Forms.Control() {Me.GRB_BatchOptions})
         Me.panelInfo.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnProjectInfo, Me.BTN_MoveModel, Me.BTN_recentFiles, Me.listMeasurementUnits, Me.LAB_L5, Me.DropDown1, Me.BTN_ImportABIM})
+        Me.listMeasurementUnits.Width = 245
         Me.RibbonGroupPanel1.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnDesignSectionInfo, Me.btnEditSection, Me.ListBoringDS})
         Me.RibbonGroup54.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnDesignSectionView, Me.btnDesignSectionAdd, Me.btnDeleteSection, Me.buttonAddBlankDS, Me.btnMoveUp, Me.btnMoveDown})
         Me.RibbonGroup44.Controls.AddRange(New System.Windows.Forms.Control() {Me.ButtonGroup2, Me.SPLT_Wizard2D, Me.BTN_Cancel})
@@ -2191,6 +2194,7 @@ Partial Class DeepMainElegant
         Me.RibbonGroup55.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_FEM_OPT, Me.BTN_FEM_STAGE_OPTIONS, Me.BTN_PassiveSofteningOpt, Me.BTN_SteppedWalls_Opt, Me.BTN_RollerLoads, Me.BTN_ImpactLoads, Me.BTN_EditBearingPlates, Me.BTN_UnsatOptions, Me.BTN_TransientParameters})
         Me.RibbonGroup9.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLT_TEST_ActiveWedges, Me.SPLT_THRUST, Me.DRP_ThrustMode, Me.SPLT_CPT, Me.SPLT_STATISTICAL_RES, Me.BTN_SOIL_EST_MAP_DOWN, Me.BTN_SOIL_EST_MAP_UP})
         Me.RibbonGroupPanel17.Controls.AddRange(New System.Windows.Forms.Control() {Me.CBX_PileAnalysisProfile, Me.BTN_EditPileAnalysisProfile, Me.SPLT_BEARING_CAP, Me.TXT_FS_Shaft, Me.TXT_FS_Bearing})
+        Me.CBX_PileAnalysisProfile.Width = 235
         Me.RibbonGroupPanel_EQ1.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_UseSeismic})
         Me.RibbonGroupPanel_EQ2.Controls.AddRange(New System.Windows.Forms.Control() {Me.RTXT_EQ_Ax, Me.RTXT_EQ_Az})
         Me.RibbonGroupPanel_EQ3.Controls.AddRange(New System.Windows.Forms.Control() {Me.DRP_EQ_Mode_TwoWalls, Me.TOG_EQ_ActiveCFS, Me.TOG_EQ_MO_TO_ROCK, Me.BTN_HighSeismicCriteria})
