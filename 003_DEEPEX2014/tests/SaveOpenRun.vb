@@ -73,9 +73,9 @@ Module SaveOpenRun
                     Enter(F, "TXTfr", "33.5") : Enter(F, "TXTgt", "19.25") : Enter(F, "TXTc", "3")
                     PressNamed("BTNOk") : Return
                 Case "FRM_SummaryPage"
-                    ' the results summary that Calc All shows, as the user reads it
-                    Dim G = CType(F.Controls.Find("DGV_ALL", True)(0), DataGridView)
-                    Console.WriteLine("SUMMARY " & String.Join(" ", G.Rows.Cast(Of DataGridViewRow)().Select(Function(r) r.Cells(0).Value)))
+                    ' the results summary that Calc All shows, as the user reads it: the table of the page it opens on
+                    Dim G = MainWindowRun.Descendants(CType(F.Controls.Find("TabControl1", True)(0), TabControl).SelectedTab).OfType(Of DataGridView)().First()
+                    Console.WriteLine("SUMMARY " & String.Join(" ", G.Rows.Cast(Of DataGridViewRow)().SelectMany(Function(r) r.Cells.Cast(Of DataGridViewCell)().Select(Function(c) c.Value))))
                     PressNamed("Button1") : Return
                 Case "MessageBoxForm"
                     ' the wizard's unit questions, saving and loading the results with the project: Yes;
