@@ -89,10 +89,10 @@ Partial Module MOD_SlopeStabl
     End Function
 
     ''' <summary>
-    ''' Returns True if any surface line added a point. MyN is then set to the new upper bound, and
-    ''' narm is reallocated to that size with every entry zero.
+    ''' Returns True if any surface line added a point. narm is reallocated to the new upper bound
+    ''' with every entry zero; the stage index MyN passed in is left as it was.
     ''' </summary>
-    Function InsertPointsForCustomSoilLines(ByRef xs() As Double, ByRef ys() As Double, ByRef narm() As Double, ByRef sl As List(Of ModBorings.SurfaceLine), ByRef MyN As Integer) As Boolean
+    Function InsertPointsForCustomSoilLines(ByRef xs() As Double, ByRef ys() As Double, ByRef narm() As Double, ByRef sl As List(Of ModBorings.SurfaceLine), ByVal MyN As Integer) As Boolean
 
         Dim bB As Boolean
         For Each b As ModBorings.SurfaceLine In sl
