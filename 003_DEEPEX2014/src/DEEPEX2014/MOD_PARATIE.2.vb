@@ -109,7 +109,7 @@ Namespace DEEPEX2014
             P3.Borings(DS.BoringIndex).CopyTo(MyBoring, False, False)
 
             'UPDATE BORING FROM SPT
-            If DS.SPTindex >= 0 Then
+            If DS.SPTindex >= 0 And DS.SPTindex < P3.SPT_Records.Count Then
                 MSG = "* SOIL PROPERTIES ESTIMATED FROM SPT AT RANGE " & Math.Round(DS.Soil_Equation.RANGE_PERCENT, 3) & "%"
                 If MyScratch IsNot Nothing Then MyScratch.WriteMSG(MSG)
                 DeepCommandCenter.EstimateSoilsForLayersFromSPT(MyBoring, DS, MySoils, P3.SPT_Records(DS.SPTindex), DS.Soil_Equation, P3.Slabs, P3)
