@@ -45,11 +45,11 @@ Partial Public Class FRM_QuickCalcOptions
         Section_Option_WedgeSettings = 17
         Section_Slope_Design_Approaches = 18
         Section_BasalFS_Option = 19
-        Section_Option_FS_TOE = 20
-        Section_Option_AdvancedNonLinear = 21
-        Section_Option_SLOPE_STABILITY_LAYERLINES = 22
-        Section_Option_NEGATIVE_MOMENTS = 23
-        Section_Option_OpenSees = 24
+        Section_Option_FS_TOE = 21
+        Section_Option_AdvancedNonLinear = 22
+        Section_Option_SLOPE_STABILITY_LAYERLINES = 23
+        Section_Option_NEGATIVE_MOMENTS = 24
+        Section_Option_OpenSees = 20
         Drive_Pressure_Adaptive = 25
         FHWA_PECK_CLAY = 26
     End Enum
