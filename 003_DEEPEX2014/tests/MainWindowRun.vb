@@ -84,12 +84,28 @@ Module MainWindowRun
         ' Calc All calculates a design section: every stage, and the wall's overturning factor
         Dim DS = MOD_3D_Project.Project3D.DesignSections(0)
         Try
+            ' with the slope analysis of stage 1 (Operating) on, as the Slope tab's "Slope Use" sets it
+            ' on the stage shown (the section's stage, which Stages() reads, when it has no second wall)
+            DS.Stages(1).AnalyzeSlopeStability = True
             MOD_DeepCalculator.DeepCalculator.CalculateALLnew(MOD_3D_Project.Project3D, Nothing, DS, Nothing, Nothing, 0, Nothing, 0, Nothing, False, False, False)
             Dim Stages = Enumerable.Range(0, DS.GetNumberOfStages() + 1).Select(Function(i) DS.Staging(0).S(i)).ToList()
             Console.WriteLine("DEFAULTPROJECT rtwall={0} stages={1} calculated={2} toefsrot={3}", DS.Staging(0).MyWall.UseRT_Wall,
                               Stages.Count, Stages.Where(Function(S) S.IsCalculated).Count(), Stages.Last().ToeFSrot)
+            Console.WriteLine("SLOPE calculated={0} fsrot={1} r={2}", Stages(1).SlopeStabIsCalculated, Stages(1).SLPcrit.FSrot, Stages(1).SlopeSur.R)
         Catch ex As Exception
             Console.WriteLine("DEFAULTPROJECT failed " & ex.ToString().Replace(vbLf, " "))
+        End Try
+        ' the same project in the first start's analysis level 2 (non-linear, as the start applies
+        ' its answer 901), calculated again: the calculation log that Calc All fills
+        Try
+            DeepCommandCenter.Apply_AnalysisMode(MOD_3D_Project.Project3D.DesignSections, 901)
+            Dim Log As New TextBox With {.Multiline = True}
+            MOD_DeepCalculator.DeepCalculator.CalculateALLnew(MOD_3D_Project.Project3D, Nothing, DS, Nothing, Log, 0, Nothing, 0, Nothing, False, False, False)
+            For Each L In Log.Lines.Where(Function(x) x.StartsWith("NL Analysis,"))
+                Console.WriteLine("NLLOG " & L)
+            Next
+        Catch ex As Exception
+            Console.WriteLine("NLLOG failed " & ex.ToString().Replace(vbLf, " "))
         End Try
         ' The questions below (apply to all stages?) and on closing (save the project?) come in message
         ' boxes that run inside this tick: No is posted to the window's thread.

@@ -4,56 +4,87 @@
 ''' </summary>
 Public Class MainWindowTests
 
+    ''' <summary>What the run printed, whether it ended, its exit code; run once for the tests of this class.</summary>
+    Private Shared ReadOnly Run As New Lazy(Of Tuple(Of String, Boolean, Integer))(
+        Function()
+            Dim Info As New ProcessStartInfo("mono", "App.Tests.exe") With {
+                .WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory, .UseShellExecute = False, .RedirectStandardOutput = True}
+            Info.EnvironmentVariables("MONO_IOMAP") = "all"
+            ' a home of its own: the program keeps its first-start answers and temporary files in the
+            ' user's documents folder
+            Dim Home = IO.Path.Combine(IO.Path.GetTempPath(), "mainwindow-" & Guid.NewGuid().ToString("N"))
+            IO.Directory.CreateDirectory(Home)
+            Info.EnvironmentVariables("HOME") = Home
+            Using P = Process.Start(Info)
+                Dim Output = P.StandardOutput.ReadToEndAsync()
+                Dim Ended = P.WaitForExit(180000)
+                If Not Ended Then P.Kill()
+                Dim Result = Tuple.Create(Output.Result, Ended, If(Ended, P.ExitCode, -1))
+                IO.Directory.Delete(Home, True)
+                Return Result
+            End Using
+        End Function)
+
     <Fact>
     Public Sub MainWindowShowsItsRibbonTreeAndDrawingAreaAndCloses()
-        Dim Dir = AppDomain.CurrentDomain.BaseDirectory
-        Dim Info As New ProcessStartInfo("mono", "App.Tests.exe") With {
-            .WorkingDirectory = Dir, .UseShellExecute = False, .RedirectStandardOutput = True}
-        Info.EnvironmentVariables("MONO_IOMAP") = "all"
-        ' a home of its own: the program keeps its first-start answers and temporary files in the
-        ' user's documents folder
-        Dim Home = IO.Path.Combine(IO.Path.GetTempPath(), "mainwindow-" & Guid.NewGuid().ToString("N"))
-        IO.Directory.CreateDirectory(Home)
-        Info.EnvironmentVariables("HOME") = Home
-        Using P = Process.Start(Info)
-            Dim Output = P.StandardOutput.ReadToEndAsync()
-            Dim Ended = P.WaitForExit(180000)
-            If Not Ended Then P.Kill()
-            Assert.True(Ended, "the main window did not close")
-            Dim Line = Output.Result.Split({vbLf}, StringSplitOptions.None).FirstOrDefault(Function(L) L.StartsWith("MAINWINDOW"))
-            Assert.True(Line IsNot Nothing, Output.Result)
-            Dim V = Line.Split(" "c).Skip(1).ToDictionary(Function(S) S.Split("="c)(0), Function(S) S.Split("="c)(1).Trim())
-            Assert.True(CInt(V("tabs")) > 0 AndAlso CInt(V("groups")) > 0 AndAlso CInt(V("buttons")) > 0, Line)
-            Assert.Equal("True", V("tree"))
-            Assert.True(CInt(V("treenodes")) > 0, Line)
-            Assert.Equal("True", V("drawing"))
-            ' the texts the code reads with lstr, from the strings file of a first start's language
-            Dim Strings = Output.Result.Split({vbLf}, StringSplitOptions.None).First(Function(L) L.StartsWith("STRINGS")).Trim()
-            Assert.True(CInt(Strings.Split(" "c)(2).Split("="c)(1)) > 800, Strings)
-            Assert.EndsWith("missing=", Strings)
-            Assert.StartsWith("STRINGS language=English ", Strings)
-            ' no tab a user is offered is empty, and every button it shows lies within the window
-            Dim Tabs = Output.Result.Split({vbLf}, StringSplitOptions.None).Where(Function(L) L.StartsWith("RIBBONTAB ")).ToList()
-            Assert.Equal(CInt(V("tabs")), Tabs.Count)
-            For Each T In Tabs
-                Dim F = T.Trim().Split("|"c)
-                Assert.True(CInt(F(1).Split("="c)(1)) > 0 AndAlso CInt(F(2).Split("="c)(1)) > 0, T)
-                Assert.True(F(3) = "cut=0", T)
-                Assert.DoesNotContain("RibbonTabPage", F(0))
-            Next
-            ' the start's default quay wall is calculated through every stage
-            Dim Def = Output.Result.Split({vbLf}, StringSplitOptions.None).First(Function(L) L.StartsWith("DEFAULTPROJECT")).Trim()
-            Dim D = Def.Split(" "c).Skip(1).Where(Function(S) S.Contains("=")).ToDictionary(Function(S) S.Split("="c)(0), Function(S) S.Split("="c)(1))
-            Assert.True(D.ContainsKey("rtwall") AndAlso D("rtwall") = "True", Def)
-            Assert.Equal(D("stages"), D("calculated"))
-            Assert.True(CDbl(D("toefsrot")) > 0, Def)
-            ' a toggle and a button of shared handlers store the option their Tag names (K0 and Ka = 2;
-            ' the US LRFD code mode's steel code ASCE7_22_3A = 36)
-            Assert.Contains("TAGS supportmoments=2 steelcode=36", Output.Result)
-            Assert.Contains("MAINWINDOW closed", Output.Result)
-            Assert.Equal(0, P.ExitCode)
-        End Using
-        IO.Directory.Delete(Home, True)
+        Dim Output = Run.Value.Item1
+        Assert.True(Run.Value.Item2, "the main window did not close")
+        Dim Line = Output.Split({vbLf}, StringSplitOptions.None).FirstOrDefault(Function(L) L.StartsWith("MAINWINDOW"))
+        Assert.True(Line IsNot Nothing, Output)
+        Dim V = Line.Split(" "c).Skip(1).ToDictionary(Function(S) S.Split("="c)(0), Function(S) S.Split("="c)(1).Trim())
+        Assert.True(CInt(V("tabs")) > 0 AndAlso CInt(V("groups")) > 0 AndAlso CInt(V("buttons")) > 0, Line)
+        Assert.Equal("True", V("tree"))
+        Assert.True(CInt(V("treenodes")) > 0, Line)
+        Assert.Equal("True", V("drawing"))
+        ' the texts the code reads with lstr, from the strings file of a first start's language
+        Dim Strings = Output.Split({vbLf}, StringSplitOptions.None).First(Function(L) L.StartsWith("STRINGS")).Trim()
+        Assert.True(CInt(Strings.Split(" "c)(2).Split("="c)(1)) > 800, Strings)
+        Assert.EndsWith("missing=", Strings)
+        Assert.StartsWith("STRINGS language=English ", Strings)
+        ' no tab a user is offered is empty, and every button it shows lies within the window
+        Dim Tabs = Output.Split({vbLf}, StringSplitOptions.None).Where(Function(L) L.StartsWith("RIBBONTAB ")).ToList()
+        Assert.Equal(CInt(V("tabs")), Tabs.Count)
+        For Each T In Tabs
+            Dim F = T.Trim().Split("|"c)
+            Assert.True(CInt(F(1).Split("="c)(1)) > 0 AndAlso CInt(F(2).Split("="c)(1)) > 0, T)
+            Assert.True(F(3) = "cut=0", T)
+            Assert.DoesNotContain("RibbonTabPage", F(0))
+        Next
+        ' the start's default quay wall is calculated through every stage
+        Dim Def = Output.Split({vbLf}, StringSplitOptions.None).First(Function(L) L.StartsWith("DEFAULTPROJECT")).Trim()
+        Dim D = Def.Split(" "c).Skip(1).Where(Function(S) S.Contains("=")).ToDictionary(Function(S) S.Split("="c)(0), Function(S) S.Split("="c)(1))
+        Assert.True(D.ContainsKey("rtwall") AndAlso D("rtwall") = "True", Def)
+        Assert.Equal(D("stages"), D("calculated"))
+        Assert.True(CDbl(D("toefsrot")) > 0, Def)
+        ' a toggle and a button of shared handlers store the option their Tag names (K0 and Ka = 2;
+        ' the US LRFD code mode's steel code ASCE7_22_3A = 36)
+        Assert.Contains("TAGS supportmoments=2 steelcode=36", Output)
+        Assert.Contains("MAINWINDOW closed", Output)
+        Assert.Equal(0, Run.Value.Item3)
+    End Sub
+
+    <Fact>
+    Public Sub DefaultProjectsSlopeGetsTheBishopFactorOfItsCircle()
+        ' Calc All with the slope analysis of stage 1 (Operating) on: the search's one centre (0, 0)
+        ' and its largest radius, 80 ft, give the critical circle, through the fill, under the
+        ' caisson (150 pcf) and out on the sea bed. By hand (Bishop, sand 120 pcf, phi 30, water
+        ' 64 pcf at 0 behind and -5 in front, the 6 kips/ft mooring pull at (0, 9.98) resisting)
+        ' on the chords the program slices: 4.785; on the exact arc: 4.637.
+        Dim Line = Run.Value.Item1.Split({vbLf}, StringSplitOptions.None).First(Function(L) L.StartsWith("SLOPE "))
+        Dim V = Line.Trim().Split(" "c).Skip(1).ToDictionary(Function(S) S.Split("="c)(0), Function(S) S.Split("="c)(1))
+        Assert.True(V("calculated") = "True", Line)
+        Assert.Equal(80.0, CDbl(V("r")))
+        Assert.InRange(CDbl(V("fsrot")), 4.785 * 0.98, 4.785 * 1.02)
+    End Sub
+
+    <Fact>
+    Public Sub DefaultProjectsNonLinearRunReportsEachStage()
+        ' the non-linear engine's stand-in gives no results: Calc All's log says so for each stage
+        Dim Lines = Run.Value.Item1.Split({vbLf}, StringSplitOptions.None).Where(Function(L) L.StartsWith("NLLOG ")).Select(Function(L) L.Trim()).ToList()
+        Assert.Equal({"NLLOG NL Analysis, Stage Number 0 name: Initial did not converge - Results not available.",
+                      "NLLOG NL Analysis, Stage Number 1 name: Operating did not converge - Results not available.",
+                      "NLLOG NL Analysis, Stage Number 2 name: Low wave did not converge - Results not available.",
+                      "NLLOG NL Analysis, Stage Number 3 name: Seismic did not converge - Results not available."}, Lines)
     End Sub
 
 End Class
