@@ -119,6 +119,8 @@ Public Class LayerData : Inherits Form
 
     Private Sub BTNOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTNok.Click
 
+        ' Leaves the grid's new row, so that Mono drops a layer added as the new row was entered.
+        DGV.CurrentCell = Nothing
         GetVals = True
 
         Me.Hide()
@@ -1059,9 +1061,15 @@ Public Class LayerData : Inherits Form
         End Try
     End Sub
 
-    ' CellEndEdit, which follows CellValidated once the typed value is in the cell: Mono raises
-    ' CellValidated before it stores the value, so the cell would still hold the old one here.
-    Private Sub DGV2_CellValidated(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DGV.CellEndEdit
+    ' Run once the grid has ended its edit (posted from CellEndEdit): Mono raises CellValidated
+    ' before it stores the value, a value typed in the new row reads as Nothing until the edit has
+    ' ended, and the grid rebuilt below while Mono's grid ends its edit leaves its current cell
+    ' outside the grid.
+    Private Sub DGV2_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DGV.CellEndEdit
+        BeginInvoke(New DataGridViewCellEventHandler(AddressOf DGV2_CellValidated), sender, e)
+    End Sub
+
+    Private Sub DGV2_CellValidated(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
         Dim i, j, b, k As Integer
         Dim myNewStr As String = ""
         Dim AutoKo, MyNumber1 As Double
@@ -1234,7 +1242,11 @@ Public Class LayerData : Inherits Form
         f = BoringList.SelectedIndex + 1
         S = DGV.Rows.Count
         If S < 1 Then Exit Sub
-        Update_DGV2(BorTemp(f))
+        ' Mono raises UserAddedRow as the new row is entered, and UserDeletedRow alone as it is left
+        ' without a value: the layer added for it is dropped, and the grid is rebuilt once it has
+        ' moved its current cell.
+        If BorTemp(f).MyLayers.Count > S Then BorTemp(f).MyLayers.RemoveAt(S)
+        BeginInvoke(Sub() Update_DGV2(BorTemp(f)))
     End Sub
 
     Private Sub GetLayerSections(ByVal i As Integer)
