@@ -1107,10 +1107,12 @@ EditWall:
                                                                 CurrentWall = c
                                                                 CurrentGenMenuCommand = -1
                                                                 GeneralActMenu.Tag = 0
-                                                                GeneralActMenu.Show(Me, MouseCur)
-                                                                j = CurrentGenMenuCommand
+                                                                ' The wall is the menu's item before it shows: Mono runs
+                                                                ' the chosen command inside Show.
                                                                 CurrentItemType = 5
                                                                 CurrentItemIndex = c
+                                                                GeneralActMenu.Show(Me, MouseCur)
+                                                                j = CurrentGenMenuCommand
                                                             End If
                                                             GoTo skiphere
                                                     End Select
