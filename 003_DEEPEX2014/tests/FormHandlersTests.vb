@@ -342,4 +342,32 @@ Public Class FormHandlersTests
         Assert.True(CType(M(f, "MyTimer"), Timer).Enabled)
         f.Dispose()
     End Sub
+
+    <Fact>
+    Public Sub AWallRightClickedInTheDrawingGoesIntoEveryStageFromItsMenu()
+        ' File > New's wall is in no stage; a second stage as the Add stage command makes it. A right
+        ' click on the drawn wall shows the general menu: All Stages > Activate puts it into both.
+        Dim DS = MOD_3D_Project.Project3D.DesignSections(0)
+        DS.AddStage(MOD_3D_Project.Project3D, "")
+        DS.Nstages = DS.GetNumberOfStages()
+        Assert.All(DS.Staging(0).S, Sub(s) Assert.False(s.BaseWallIsActive))
+        Dim host As New Form With {.Size = New Drawing.Size(1000, 700)}
+        Dim f As New FormMainNew(0) With {.Dock = DockStyle.Fill}
+        host.Controls.Add(f)
+        host.Show()
+        GetType(FormMainNew).GetMethod("DrawRoutines123", BF).Invoke(f, Nothing)
+        Dim box = DS.Staging(0).MyWall.DetectPath.GRP.GetBounds()
+        GetType(FormMainNew).GetField("MouseCur", BF).SetValue(f, New Drawing.Point(CInt(box.X + box.Width / 2), CInt(box.Y + box.Height / 2)))
+        GetType(FormMainNew).GetField("ButtonIsRight", BF).SetValue(f, True)
+        ' Mono's menu runs a loop of its own while it shows: the user's choice, then it closes (Hide,
+        ' Mono's own)
+        Dim menu As ContextMenu = M(f, "GeneralActMenu")
+        AddHandler menu.Popup, Sub() f.BeginInvoke(New MethodInvoker(Sub()
+                                                     CType(M(f, "Gen_AllAct"), MenuItem).PerformClick()
+                                                     GetType(ContextMenu).GetMethod("Hide", BF).Invoke(menu, Nothing)
+                                                 End Sub))
+        GetType(FormMainNew).GetMethod("DetectMouseIsOver", BF).Invoke(f, {0, False, MOD_3D_Project.Project3D})
+        host.Dispose()
+        Assert.All(DS.Staging(0).S, Sub(s) Assert.True(s.BaseWallIsActive))
+    End Sub
 End Class
