@@ -4,7 +4,7 @@
 ' popup menu; tabs and groups are captioned by what they hold. Handles clauses wire the events.
 ' A control whose code writes its caption as Tag & value carries the caption from its name in Tag.
 ' A control whose name says nothing (Button1, DropDown1, Label1, ...) is captioned by what its handler does or
-' what it labels; the unit and pile profile boxes are as wide as their longest item. One no code handles is not offered.
+' what it labels; the unit and pile profile boxes are as wide as their longest item. One no code handles is not offered, nor a split button's popup that holds only separators or nothing.
 Namespace DEEPEX2014
 Partial Class DeepMainElegant
 
@@ -375,7 +375,7 @@ Partial Class DeepMainElegant
         Me.RBTM_ALL_LRFD13th = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_LRFD13th", .Text = "ALL LRFD13th"}
         Me.RBTM_ALL_Italian_UNI = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_Italian_UNI", .Text = "ALL Italian UNI"}
         Me.RBTM_ALL_BS_Steel = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_BS_Steel", .Text = "ALL BS Steel"}
-        Me.RBTM_ALL_Other = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_Other", .Text = "ALL Other"}
+        Me.RBTM_ALL_Other = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_Other", .Text = "ALL Other", .Visible = False}
         Me.PopupMenu21 = New Elegant.Ui.PopupMenu()
         Me.RBTM_CONC_E207 = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_E207", .Text = "CONC E207"}
         Me.RBTM_CONC_ACI2008 = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_ACI2008", .Text = "CONC ACI2008"}
@@ -622,9 +622,9 @@ Partial Class DeepMainElegant
         Me.BTN_ExtractCPTtoBorings = New Elegant.Ui.Button() With {.Name = "BTN_ExtractCPTtoBorings", .Text = "ExtractCPTtoBorings"}
         Me.Button4 = New Elegant.Ui.Button() With {.Name = "Button4", .Text = "CPT Logs"}
         Me.RibbonGroup23 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup23", .Text = "Save and open"}
-        Me.DropSave = New Elegant.Ui.DropDown() With {.Name = "DropSave", .Text = "DropSave"}
+        Me.DropSave = New Elegant.Ui.DropDown() With {.Name = "DropSave", .Text = "Save"}
         Me.PopupMenu41 = New Elegant.Ui.PopupMenu()
-        Me.DropOpen = New Elegant.Ui.DropDown() With {.Name = "DropOpen", .Text = "DropOpen"}
+        Me.DropOpen = New Elegant.Ui.DropDown() With {.Name = "DropOpen", .Text = "Open"}
         Me.PopupMenu42 = New Elegant.Ui.PopupMenu()
         Me.BTN_Save2 = New Elegant.Ui.Button() With {.Name = "BTN_Save2", .Text = "Save2"}
         Me.BTN_Open2 = New Elegant.Ui.Button() With {.Name = "BTN_Open2", .Text = "Open2"}
@@ -682,7 +682,7 @@ Partial Class DeepMainElegant
         Me.btnMoveUp = New Elegant.Ui.Button() With {.Name = "btnMoveUp", .Text = "MoveUp"}
         Me.btnMoveDown = New Elegant.Ui.Button() With {.Name = "btnMoveDown", .Text = "MoveDown"}
         Me.buttonAddBlankDS = New Elegant.Ui.Button() With {.Name = "buttonAddBlankDS", .Text = "buttonAddBlankDS"}
-        Me.BTN_VisitPellavia = New Elegant.Ui.Button() With {.Name = "BTN_VisitPellavia", .Text = "VisitPellavia"}
+        Me.BTN_VisitPellavia = New Elegant.Ui.Button() With {.Name = "BTN_VisitPellavia", .Text = "VisitPellavia", .Visible = False}
         Me.ColumnHeader2 = New System.Windows.Forms.ColumnHeader() With {.Name = "ColumnHeader2"}
         Me.ColumnHeader3 = New System.Windows.Forms.ColumnHeader() With {.Name = "ColumnHeader3"}
         Me.ColumnHeader4 = New System.Windows.Forms.ColumnHeader() With {.Name = "ColumnHeader4"}
@@ -716,7 +716,7 @@ Partial Class DeepMainElegant
         Me.btnToolExcavate2 = New Elegant.Ui.ToggleButton() With {.Name = "btnToolExcavate2", .Text = "ToolExcavate2"}
         Me.btnToolBackfill2 = New Elegant.Ui.ToggleButton() With {.Name = "btnToolBackfill2", .Text = "ToolBackfill2"}
         Me.Separator45 = New Elegant.Ui.Separator() With {.Name = "Separator45"}
-        Me.DRP_ThrustMode = New Elegant.Ui.DropDown() With {.Name = "DRP_ThrustMode", .Text = "ThrustMode"}
+        Me.DRP_ThrustMode = New Elegant.Ui.DropDown() With {.Name = "DRP_ThrustMode", .Text = "ThrustMode", .Visible = False}
         Me.PopupMenu49 = New Elegant.Ui.PopupMenu()
         Me.BTN_ThrustAuto = New Elegant.Ui.Button() With {.Name = "BTN_ThrustAuto", .Text = "ThrustAuto"}
         Me.BTN_Thrust_Man0 = New Elegant.Ui.Button() With {.Name = "BTN_Thrust_Man0", .Text = "Thrust Man0"}
@@ -859,10 +859,10 @@ Partial Class DeepMainElegant
         Me.TOG_BlackWhite3D = New Elegant.Ui.ToggleButton() With {.Name = "TOG_BlackWhite3D", .Text = "BlackWhite3D"}
         Me.BTN_3DExplode = New Elegant.Ui.Button() With {.Name = "BTN_3DExplode", .Text = "3DExplode"}
         Me.BTN_StartSettings = New Elegant.Ui.Button() With {.Name = "BTN_StartSettings", .Text = "StartSettings"}
-        Me.BTN_SCODES_GEN_CALTRANS_12 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_CALTRANS_12", .Text = "SCODES GEN CALTRANS 12"}
+        Me.BTN_SCODES_GEN_CALTRANS_12 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_CALTRANS_12", .Text = "SCODES GEN CALTRANS 12", .Visible = False}
         Me.Button5 = New Elegant.Ui.Button() With {.Name = "Button5", .Text = "Button5"}
         Me.Separator8 = New Elegant.Ui.Separator() With {.Name = "Separator8"}
-        Me.BTN_SCODES_GEN_CALTRANS_12_MOD = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_CALTRANS_12_MOD", .Text = "SCODES GEN CALTRANS 12 MOD"}
+        Me.BTN_SCODES_GEN_CALTRANS_12_MOD = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_CALTRANS_12_MOD", .Text = "SCODES GEN CALTRANS 12 MOD", .Visible = False}
         Me.Separator50 = New Elegant.Ui.Separator() With {.Name = "Separator50"}
         Me.Separator84 = New Elegant.Ui.Separator() With {.Name = "Separator84"}
         Me.Separator38 = New Elegant.Ui.Separator() With {.Name = "Separator38"}
@@ -2348,7 +2348,8 @@ Partial Class DeepMainElegant
         Me.PopupMenu29.Items.AddRange(New System.Windows.Forms.Control() {Me.Separator22})
         Me.PopupMenu39.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_NailsIncludeShear, Me.BTN_NailsIgnoreShear, Me.Separator46, Me.BTN_SoilNails_External, Me.BTN_SoilNails_Internal})
         Me.PopupMenu40.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_ImportGeologismiki, Me.BTN_ExtractCPTtoBorings, Me.Button4})
-        Me.PopupMenu42.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_Save2, Me.BTN_Open2})
+        Me.PopupMenu41.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_Save2})
+        Me.PopupMenu42.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_Open2})
         Me.PopupMenu43.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_AdjustKoWithFR, Me.TOG_UseActualKaKPinParatie, Me.Separator51, Me.TOG_AllowSlaveTension})
         Me.PopupMenu44.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_DrawGWT, Me.TOG_DrawPorePressureLine, Me.Separator53, Me.RBTN_Water_DefineUserPress, Me.Separator54, Me.TOG_UseWaterLiner, Me.BTN_IntegrityCheck, Me.Separator55, Me.TOG_FR_OnClays1, Me.Separator56, Me.TOG_FR_OnClays2, Me.BTN_WaveOptions, Me.RBTN_Results_WavePressures, Me.BTN_WAVE_OPTS, Me.TOG_TIDAL, Me.BTN_FloodAnalysisSettings, Me.TOG_WAVE_ISFLOODING, Me.TOG_FLOW_ISFLOODING})
         Me.PopupMenu4.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_CF_TAB_0, Me.TOG_CF_TAB_1, Me.TOG_CF_TAB_2, Me.TOG_CF_TAB_3, Me.Separator57, Me.TOG_CustomResultAxisPos})
@@ -2563,8 +2564,6 @@ Partial Class DeepMainElegant
         Me.DRP_SCODES_CALTRANS.Popup = Me.PopupMenu135
         Me.DRP_CAP_PLAN_REACT.Popup = Me.PopupMenu137
         Me.DropDown1.Popup = Me.ApplicationMenuRightPanePopupMenu1
-        Me.RBTN_SCODES_EDIT.Popup = Me.PopupMenu30
-        Me.SPLT_Settlements.Popup = Me.PopupMenu55
         Me.DRP_Supports.Popup = Me.PopupMenu56
         Me.DRP_Loads.Popup = Me.PopupMenu57
         Me.DRP_SCODES_USACE.Popup = Me.PopupMenu138
