@@ -168,10 +168,10 @@ Partial Public Class FormMainNew
                                                 If ButtonIsRight Then
                                                     CurrentGenMenuCommand = -1
                                                     GeneralActMenu.Tag = 0
-                                                    GeneralActMenu.Show(Me, MouseCur)
-                                                    j = CurrentGenMenuCommand
                                                     CurrentItemType = SEL_ITEM_HEELBLOCK
                                                     CurrentItemIndex = c
+                                                    GeneralActMenu.Show(Me, MouseCur)
+                                                    j = CurrentGenMenuCommand
                                                 End If
                                             Else
                                                 c = MOD_NewDrawingFunctions.DetectSupportPixel(P3.DesignSections(SectionCur).Supports, MouseCur.X, MouseCur.Y, SelectedItemChanged)
@@ -287,10 +287,10 @@ Partial Public Class FormMainNew
                                                                     If ButtonIsRight Then
                                                                         CurrentGenMenuCommand = -1
                                                                         GeneralActMenu.Tag = 0
-                                                                        GeneralActMenu.Show(Me, MouseCur)
-                                                                        j = CurrentGenMenuCommand
                                                                         CurrentItemType = 3
                                                                         CurrentItemIndex = c
+                                                                        GeneralActMenu.Show(Me, MouseCur)
+                                                                        j = CurrentGenMenuCommand
                                                                     End If
                                                                     GoTo skiphere
                                                             End Select
@@ -309,10 +309,10 @@ Partial Public Class FormMainNew
                                                                     If ButtonIsRight Then
                                                                         CurrentGenMenuCommand = -1
                                                                         GeneralActMenu.Tag = 0
-                                                                        GeneralActMenu.Show(Me, MouseCur)
-                                                                        j = CurrentGenMenuCommand
                                                                         CurrentItemType = 7
                                                                         CurrentItemIndex = c
+                                                                        GeneralActMenu.Show(Me, MouseCur)
+                                                                        j = CurrentGenMenuCommand
                                                                     End If
                                                                     GoTo skiphere
                                                             End Select
@@ -331,10 +331,10 @@ Partial Public Class FormMainNew
                                                                     If ButtonIsRight Then
                                                                         CurrentGenMenuCommand = -1
                                                                         GeneralActMenu.Tag = 0
-                                                                        GeneralActMenu.Show(Me, MouseCur)
-                                                                        j = CurrentGenMenuCommand
                                                                         CurrentItemType = 6
                                                                         CurrentItemIndex = c
+                                                                        GeneralActMenu.Show(Me, MouseCur)
+                                                                        j = CurrentGenMenuCommand
                                                                     End If
                                                                     GoTo skiphere
                                                             End Select
@@ -396,9 +396,9 @@ Partial Public Class FormMainNew
                                                             ' repaint through UpdateGenTreeNow, unlike the other
                                                             ' general-menu items.
                                                             If ButtonIsRight Then
-                                                                GeneralActMenu.Show(Me, MouseCur)
                                                                 CurrentItemType = 8
                                                                 CurrentItemIndex = c
+                                                                GeneralActMenu.Show(Me, MouseCur)
                                                                 j = CurrentGenMenuCommand
                                                                 ButtonIsRight = False
                                                                 ClickIs = 0
@@ -432,10 +432,10 @@ Partial Public Class FormMainNew
                                                             ElseIf ButtonIsRight Then
                                                                 CurrentGenMenuCommand = -1
                                                                 GeneralActMenu.Tag = 0
-                                                                GeneralActMenu.Show(Me, MouseCur)
-                                                                j = CurrentGenMenuCommand
                                                                 CurrentItemType = 0
                                                                 CurrentItemIndex = c
+                                                                GeneralActMenu.Show(Me, MouseCur)
+                                                                j = CurrentGenMenuCommand
                                                             End If
                                                             GoTo skiphere
                                                     End Select
@@ -456,10 +456,10 @@ Partial Public Class FormMainNew
                                                             If ButtonIsRight Then
                                                                 CurrentGenMenuCommand = -1
                                                                 GeneralActMenu.Tag = 0
-                                                                GeneralActMenu.Show(Me, MouseCur)
-                                                                j = CurrentGenMenuCommand
                                                                 CurrentItemType = SEL_ITEM_PRESCRIBED
                                                                 CurrentItemIndex = c
+                                                                GeneralActMenu.Show(Me, MouseCur)
+                                                                j = CurrentGenMenuCommand
                                                             End If
                                                             GoTo skiphere
                                                         End If
@@ -534,10 +534,10 @@ Partial Public Class FormMainNew
                                                             If ButtonIsRight Then
                                                                 CurrentGenMenuCommand = -1
                                                                 GeneralActMenu.Tag = 0
-                                                                GeneralActMenu.Show(Me, MouseCur)
-                                                                j = CurrentGenMenuCommand
                                                                 CurrentItemType = 1
                                                                 CurrentItemIndex = c
+                                                                GeneralActMenu.Show(Me, MouseCur)
+                                                                j = CurrentGenMenuCommand
                                                             End If
                                                             GoTo skiphere
                                                     End Select
@@ -556,10 +556,10 @@ Partial Public Class FormMainNew
                                                             If ButtonIsRight Then
                                                                 CurrentGenMenuCommand = -1
                                                                 GeneralActMenu.Tag = 0
-                                                                GeneralActMenu.Show(Me, MouseCur)
-                                                                j = CurrentGenMenuCommand
                                                                 CurrentItemType = 2
                                                                 CurrentItemIndex = c
+                                                                GeneralActMenu.Show(Me, MouseCur)
+                                                                j = CurrentGenMenuCommand
                                                             End If
                                                             GoTo skiphere
                                                     End Select
@@ -591,10 +591,10 @@ Partial Public Class FormMainNew
                                                                     End If
                                                                     CurrentGenMenuCommand = -1
                                                                     GeneralActMenu.Tag = 0
-                                                                    GeneralActMenu.Show(Me, MouseCur)
-                                                                    j = CurrentGenMenuCommand
                                                                     CurrentItemType = 4 'ELEMENT
                                                                     CurrentItemIndex = c
+                                                                    GeneralActMenu.Show(Me, MouseCur)
+                                                                    j = CurrentGenMenuCommand
                                                                 End If
                                                                 GoTo skiphere
                                                         End Select
@@ -1065,10 +1065,10 @@ Partial Public Class FormMainNew
                                                             If ButtonIsRight Then
                                                                 CurrentGenMenuCommand = -1
                                                                 GeneralActMenu.Tag = 0
-                                                                GeneralActMenu.Show(Me, MouseCur)
-                                                                j = CurrentGenMenuCommand
                                                                 CurrentItemType = SEL_ITEM_UTILITY2D
                                                                 CurrentItemIndex = c
+                                                                GeneralActMenu.Show(Me, MouseCur)
+                                                                j = CurrentGenMenuCommand
                                                             End If
                                                             GoTo skiphere
                                                         End If
@@ -1128,10 +1128,9 @@ TESTSLIDE2:
                                                                 GeneralActMenu.Tag = 0
 
                                                                 CurrentItemIndex = c
+                                                                CurrentItemType = 9 'TYPE= WALL
                                                                 GeneralActMenu.Show(Me, MouseCur)
                                                                 j = CurrentGenMenuCommand
-                                                                CurrentItemType = 9 'TYPE= WALL
-                                                                CurrentItemIndex = c
                                                             End If
                                                             GoTo skiphere
                                                     End Select
