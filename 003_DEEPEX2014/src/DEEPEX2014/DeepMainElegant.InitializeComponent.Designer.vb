@@ -189,7 +189,7 @@ Partial Class DeepMainElegant
         Me.RibbonGroup64 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup64", .Text = "View"}
         Me.TLSTR_TopView = New Elegant.Ui.Button() With {.Name = "TLSTR_TopView", .Text = "TLSTR TopView"}
         Me.TLSTR_2Dplan = New Elegant.Ui.Button() With {.Name = "TLSTR_2Dplan", .Text = "TLSTR 2Dplan"}
-        Me.TLSTR_3D = New Elegant.Ui.Button() With {.Name = "TLSTR_3D", .Text = "TLSTR 3D"}
+        Me.TLSTR_3D = New Elegant.Ui.Button() With {.Name = "TLSTR_3D", .Text = "TLSTR 3D", .Visible = False}
         Me.RibbonGroup65 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup65", .Text = "Draw to graphics"}
         Me.Label19 = New Elegant.Ui.Label() With {.Name = "Label19", .Text = "Item to Draw"}
         Me.CBX_DrawItemToGraphics = New Elegant.Ui.ComboBox() With {.Name = "CBX_DrawItemToGraphics"}
@@ -203,14 +203,14 @@ Partial Class DeepMainElegant
         Me.RBTN_StageTimes = New Elegant.Ui.Button() With {.Name = "RBTN_StageTimes", .Text = "StageTimes"}
         Me.RBTN_Expenses = New Elegant.Ui.Button() With {.Name = "RBTN_Expenses", .Text = "Expenses"}
         Me.ListBoringDS = New Elegant.Ui.ComboBox() With {.Name = "ListBoringDS"}
-        Me.RTXT_SurfaceEL_EL = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_SurfaceEL_EL"}
-        Me.RTXT_SurfaceEL_Center = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_SurfaceEL_Center"}
-        Me.RTXT_SurfaceEL_R = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_SurfaceEL_R"}
+        Me.RTXT_SurfaceEL_EL = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_SurfaceEL_EL", .DecimalPlaces = 3}
+        Me.RTXT_SurfaceEL_Center = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_SurfaceEL_Center", .DecimalPlaces = 3}
+        Me.RTXT_SurfaceEL_R = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_SurfaceEL_R", .DecimalPlaces = 3}
         Me.Separator6 = New Elegant.Ui.Separator() With {.Name = "Separator6"}
         Me.RibbonDrop_SurfaceOptions = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_SurfaceOptions", .Text = "SurfaceOptions"}
-        Me.RTXT_Water_Left = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_Water_Left"}
-        Me.RTXT_Water_Center = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_Water_Center"}
-        Me.RTXT_Water_Right = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_Water_Right"}
+        Me.RTXT_Water_Left = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_Water_Left", .DecimalPlaces = 3}
+        Me.RTXT_Water_Center = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_Water_Center", .DecimalPlaces = 3}
+        Me.RTXT_Water_Right = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_Water_Right", .DecimalPlaces = 3}
         Me.BTN_Stage_Add = New Elegant.Ui.Button() With {.Name = "BTN_Stage_Add", .Text = "Stage Add"}
         Me.Label1 = New Elegant.Ui.Label() With {.Name = "Label1", .Text = "Water EL"}
         Me.RibbonDrop_DrainedMode = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_DrainedMode", .Text = "DrainedMode", .Tag = "DrainedMode: "}
@@ -658,7 +658,7 @@ Partial Class DeepMainElegant
         Me.TOG_CF_TAB_3 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CF_TAB_3", .Text = "CF TAB 3", .Tag = 3}
         Me.Separator57 = New Elegant.Ui.Separator() With {.Name = "Separator57"}
         Me.TOG_CustomResultAxisPos = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CustomResultAxisPos", .Text = "CustomResultAxisPos"}
-        Me.NUM_ResultAxesZ = New Elegant.Ui.NumericUpDown() With {.Name = "NUM_ResultAxesZ"}
+        Me.NUM_ResultAxesZ = New Elegant.Ui.NumericUpDown() With {.Name = "NUM_ResultAxesZ", .DecimalPlaces = 3}
         Me.Ribbon_Scracth = New Elegant.Ui.RibbonGroup() With {.Name = "Ribbon_Scracth", .Text = "Scratch"}
         Me.BTN_OpenScratch = New Elegant.Ui.Button() With {.Name = "BTN_OpenScratch", .Text = "OpenScratch"}
         Me.Separator58 = New Elegant.Ui.Separator() With {.Name = "Separator58"}
@@ -692,7 +692,7 @@ Partial Class DeepMainElegant
         Me.PopupMenu45 = New Elegant.Ui.PopupMenu()
         Me.BTN_TrenchResults = New Elegant.Ui.Button() With {.Name = "BTN_TrenchResults", .Text = "TrenchResults"}
         Me.BTN_Trench_TableResults = New Elegant.Ui.Button() With {.Name = "BTN_Trench_TableResults", .Text = "Trench TableResults"}
-        Me.BTN_SaveAsVersion2011_1 = New Elegant.Ui.Button() With {.Name = "BTN_SaveAsVersion2011_1", .Text = "SaveAsVersion2011 1"}
+        Me.BTN_SaveAsVersion2011_1 = New Elegant.Ui.Button() With {.Name = "BTN_SaveAsVersion2011_1", .Text = "SaveAsVersion2011 1", .Tag = "11"}
         Me.RibbonTabPageMSE = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPageMSE", .Text = "MSE walls"}
         Me.RibbonGroup25 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup25", .Text = "Soil reinforcement"}
         Me.SplitButton1 = New Elegant.Ui.SplitButton() With {.Name = "SplitButton1", .Text = "Reinforcement Options"}
@@ -820,7 +820,7 @@ Partial Class DeepMainElegant
         Me.BTN_ImportABIM = New Elegant.Ui.Button() With {.Name = "BTN_ImportABIM", .Text = "ImportABIM"}
         Me.RBTN_Hoop_Force = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Hoop_Force", .Text = "Hoop Force"}
         Me.RBTM_STR_Standard_4 = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_4", .Text = "STR Standard 4"}
-        Me.BTN_SaveAsVersion2012 = New Elegant.Ui.Button() With {.Name = "BTN_SaveAsVersion2012", .Text = "SaveAsVersion2012"}
+        Me.BTN_SaveAsVersion2012 = New Elegant.Ui.Button() With {.Name = "BTN_SaveAsVersion2012", .Text = "SaveAsVersion2012", .Tag = "12"}
         Me.BTN_StageCalculations = New Elegant.Ui.Button() With {.Name = "BTN_StageCalculations", .Text = "StageCalculations"}
         Me.DRP_STAGES_DEL = New Elegant.Ui.DropDown() With {.Name = "DRP_STAGES_DEL", .Text = "STAGES DEL"}
         Me.PopupMenu60 = New Elegant.Ui.PopupMenu()
@@ -1587,7 +1587,7 @@ Partial Class DeepMainElegant
         Me.BTN_LC_CAN_S16_9_TYP = New Elegant.Ui.Button() With {.Name = "BTN_LC_CAN_S16_9_TYP", .Text = "LC CAN S16 9 TYP"}
         Me.BTN_LC_CAN_S16_9_HIGH = New Elegant.Ui.Button() With {.Name = "BTN_LC_CAN_S16_9_HIGH", .Text = "LC CAN S16 9 HIGH"}
         Me.Separator162 = New Elegant.Ui.Separator() With {.Name = "Separator162"}
-        Me.TXT_ViewHeight = New Elegant.Ui.NumericUpDown() With {.Name = "TXT_ViewHeight"}
+        Me.TXT_ViewHeight = New Elegant.Ui.NumericUpDown() With {.Name = "TXT_ViewHeight", .DecimalPlaces = 2}
         Me.RibbonGroup33STC = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup33STC", .Text = "Stone columns and BIM"}
         Me.DRP_DRAW_STONE_COL = New Elegant.Ui.DropDown() With {.Name = "DRP_DRAW_STONE_COL", .Text = "DRAW STONE COL"}
         Me.PopupMenu106 = New Elegant.Ui.PopupMenu()
@@ -1980,7 +1980,7 @@ Partial Class DeepMainElegant
         Me.PopupMenu56 = New Elegant.Ui.PopupMenu()
         Me.Separator43 = New Elegant.Ui.Separator() With {.Name = "Separator43"}
         Me.RibbonGroup31 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup31", .Text = "Assistant"}
-        Me.DRP_Loads = New Elegant.Ui.DropDown() With {.Name = "DRP_Loads", .Text = "Loads"}
+        Me.DRP_Loads = New Elegant.Ui.DropDown() With {.Name = "DRP_Loads", .Text = "Loads", .Visible = False}
         Me.PopupMenu57 = New Elegant.Ui.PopupMenu()
         Me.TOG_PILERES_LOCAL_REACT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_PILERES_LOCAL_REACT", .Text = "PILERES LOCAL REACT"}
         Me.Separator191 = New Elegant.Ui.Separator() With {.Name = "Separator191"}
@@ -2124,8 +2124,8 @@ Partial Class DeepMainElegant
         Me.TOG_Clough = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Clough", .Text = "Clough"}
         Me.TOG_CloughUseMod = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CloughUseMod", .Text = "CloughUseMod"}
         Me.RBTM_Water_Transient = New Elegant.Ui.Button() With {.Name = "RBTM_Water_Transient", .Text = "Water Transient"}
-        Me.RTXT_EQ_Ax = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_EQ_Ax"}
-        Me.RTXT_EQ_Az = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_EQ_Az"}
+        Me.RTXT_EQ_Ax = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_EQ_Ax", .DecimalPlaces = 3}
+        Me.RTXT_EQ_Az = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_EQ_Az", .DecimalPlaces = 3}
         Me.TOG_Settle_Calc = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Settle_Calc", .Text = "Settle Calc"}
         Me.RibbonDrop_Drive = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_Drive", .Text = "Drive", .Tag = "Drive: "}
         Me.RibbonDrop_Resist = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_Resist", .Text = "Resist", .Tag = "Resist: "}
@@ -2184,16 +2184,9 @@ Partial Class DeepMainElegant
         Me.RibbonGroupPanel25.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnSoilTypes2, Me.RBTN_EditBoring2, Me.BTN_SoilChangeCommands, Me.RBTN_StatisticalSoilParam, Me.CHK_UseSoilBond, Me.SPL_BORING_SHOW})
         Me.RibbonGroupPanel32.Controls.AddRange(New System.Windows.Forms.Control() {Me.editEditWall1, Me.btnEditWall2B, Me.DropDown2, Me.BTN_STR_MatChange2, Me.MNU_UseRightWall, Me.TOG_NoWalls, Me.TOG_DrawBasementWall})
         Me.RibbonGroupPanel19.Controls.AddRange(New System.Windows.Forms.Control() {Me.RTXT_SurfaceEL_EL, Me.RTXT_SurfaceEL_Center, Me.RTXT_SurfaceEL_R, Me.Separator6, Me.RibbonDrop_SurfaceOptions, Me.Label2, Me.LAB_CenterEL, Me.Label8})
-        Me.RTXT_SurfaceEL_EL.DecimalPlaces = 3
-        Me.RTXT_SurfaceEL_Center.DecimalPlaces = 3
-        Me.RTXT_SurfaceEL_R.DecimalPlaces = 3
         Me.RibbonGroupPanel7.Controls.AddRange(New System.Windows.Forms.Control() {Me.RTXT_Water_Left, Me.RTXT_Water_Center, Me.RTXT_Water_Right, Me.RibbonDrop_WaterMode, Me.RibbonDrop_DrainedMode, Me.btnWater, Me.LAB_W_L, Me.LAB_W_C, Me.LAB_W_R, Me.Label1})
-        Me.RTXT_Water_Left.DecimalPlaces = 3
-        Me.RTXT_Water_Center.DecimalPlaces = 3
-        Me.RTXT_Water_Right.DecimalPlaces = 3
         Me.RibbonGroup22.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_ImportDXF, Me.BTN_CPT})
         Me.RibbonGroup16.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnAddStripSurcharge2, Me.btnAddSurfaceLineLoad, Me.btnAddWallSurcharge2, Me.btnAddWallLineLoad2, Me.btnDrawMoment2, Me.btnAddPrescribed2, Me.Separator75, Me.btnAddBuilding2, Me.btnDrawFooting2, Me.btnAdd3Dsurcharge, Me.Separator77, Me.SeparatorLoadAdvanced, Me.RBTN_ElasticLoadOoptions2, Me.DRP_Loads, Me.TOG_ADD_TRAIN_LOAD})
-        Me.DRP_Loads.Visible = False
         Me.RibbonGroup8.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnAddTieback3, Me.btnAddStrut3, Me.btnAddRaker2, Me.btnAddSlab2, Me.btnAddFixed2, Me.btnAddSpring2, Me.btnAddWalerSupport2, Me.btnAddHeelblock2, Me.btnDrawWalerBeam2, Me.Separator43})
         Me.RibbonGroup27.Controls.AddRange(New System.Windows.Forms.Control() {Me.DRP_Supports, Me.RDROP_AutoTB, Me.SPLT_TIEBACK_STR_MODE, Me.TOG_CNmethodStiffness, Me.TOG_SupportElements, Me.TOG_IGNORE_SUP_ELEMENTS})
         Me.RibbonGroupPanel16.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_Stage_Add, Me.DRP_STAGES_DEL, Me.btnToolExcavate2, Me.btnToolBackfill2, Me.Separator45})
@@ -2204,8 +2197,6 @@ Partial Class DeepMainElegant
         Me.CBX_PileAnalysisProfile.Width = 235
         Me.RibbonGroupPanel_EQ1.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_UseSeismic})
         Me.RibbonGroupPanel_EQ2.Controls.AddRange(New System.Windows.Forms.Control() {Me.RTXT_EQ_Ax, Me.RTXT_EQ_Az})
-        Me.RTXT_EQ_Ax.DecimalPlaces = 3
-        Me.RTXT_EQ_Az.DecimalPlaces = 3
         Me.RibbonGroupPanel_EQ3.Controls.AddRange(New System.Windows.Forms.Control() {Me.DRP_EQ_Mode_TwoWalls, Me.TOG_EQ_ActiveCFS, Me.TOG_EQ_MO_TO_ROCK, Me.BTN_HighSeismicCriteria})
         Me.RibbonGroupPanel_EQ4.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label4, Me.Label7, Me.Label5, Me.Label6, Me.RibbonDrop_EQ_Method, Me.RibbonButton6, Me.CHK_EQ_FromHexc, Me.RTXT_EQ_B, Me.RBTN_EQ_PAR_Water, Me.RBTN_EQ_EditParatie})
         Me.RibbonGroupPanel_EQ5.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_FEM_Seismic_Mode})
@@ -2245,7 +2236,6 @@ Partial Class DeepMainElegant
         Me.RibbonGroup62.Controls.AddRange(New System.Windows.Forms.Control() {Me.ToolBarButton45N, Me.ToolBarButton46N, Me.ToolBarButton47N, Me.ToolBarButton48N})
         Me.RibbonGroup63.Controls.AddRange(New System.Windows.Forms.Control() {Me.ToolBarButton45NN, Me.ToolBarButton46NN, Me.ToolBarButton47NN, Me.TLB_ShowAssumptions, Me.TLB_ShowKaKp, Me.RBTN_Show_CF, Me.RBTN_Show_Dim, Me.RBTN_Show_Assumptions, Me.RBTN_ShowXY})
         Me.RibbonGroup64.Controls.AddRange(New System.Windows.Forms.Control() {Me.TLSTR_TopView, Me.TLSTR_2Dplan, Me.TLSTR_3D, Me.RBTN_ZoomIn, Me.RBTN_ZoomOut, Me.RBTN_ZoomAll, Me.TOG_Zoom1to1})
-        Me.TLSTR_3D.Visible = False
         Me.RibbonGroup65.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label19, Me.CBX_DrawItemToGraphics, Me.btnAxesOn2, Me.RBTN_Snap})
         Me.RibbonGroup46.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_Print_Screen, Me.SPLT_Reports, Me.BTN_DXF, Me.BTN_DXF2})
         Me.RibbonGroup34W.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_REP_Print_Current, Me.BTN_REP_Print_AllDS, Me.BTN_REP_Print_DSreportALL, Me.BTN_REP_Print_DSreport, Me.BTN_REP_Print_QuickSummary, Me.BTN_REP_FullOptions, Me.BTN_REP_Options, Me.BTN_REP_PrintSummary})
@@ -2264,12 +2254,10 @@ Partial Class DeepMainElegant
         Me.Ribbon_SlopeCode.Controls.AddRange(New System.Windows.Forms.Control() {Me.LAB_SlopeCode, Me.CHK_UseSlopeCode, Me.Label12, Me.Separator7, Me.BTN_SelectSlopeCode})
         Me.RibbonGroup21.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_TableSoilNails, Me.Separator47, Me.BTN_RepositionNails, Me.btnAddNail, Me.btnAddNailGroup, Me.Separator48, Me.BTN_NailsActivate, Me.BTN_NailsDeactivate, Me.Separator49, Me.BTN_NailsErase})
         Me.Ribbon_SlopeCalculate.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_SlopeCalculate, Me.Separator52, Me.DROP_CF_Table, Me.NUM_ResultAxesZ})
-        Me.NUM_ResultAxesZ.DecimalPlaces = 3
         Me.RibbonGroup24.Controls.AddRange(New System.Windows.Forms.Control() {Me.SPLT_Trench, Me.BTN_AnalyzeTrench})
         Me.RibbonGroup25.Controls.AddRange(New System.Windows.Forms.Control() {Me.SplitButton1, Me.TOG_Draw_SoilReinforcement, Me.TOG_DrawSoilReinforcementGroup, Me.btnDrawSoilNailFace, Me.TogDrawSoilReinfOnWall, Me.TOG_TreatWallAsLagging, Me.BTN_DriveMSE})
         Me.RibbonGroupMSE.Controls.AddRange(New System.Windows.Forms.Control() {Me.Tog_AddMSE, Me.SPLT_MSE_Options})
         Me.RibbonGroup33MSE.Controls.AddRange(New System.Windows.Forms.Control() {Me.TXT_MSE_FS_GEO, Me.TXT_MSE_PHI_STR, Me.Separator161GR, Me.GRP_GRAV_ROT_FS, Me.DRP_MSE_Sliding, Me.DRP_MSE_BEARING, Me.TXT_ViewHeight})
-        Me.TXT_ViewHeight.DecimalPlaces = 2
         Me.RibbonGroup10.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_SensitivityAnalysisOptions})
         Me.RIB_sensitivityResults.Controls.AddRange(New System.Windows.Forms.Control() {Me.TOG_FEM_PERFORM_C_PHI})
         Me.RibbonGroup12.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_runSensitivity, Me.CBX_Sens_Variable})
@@ -2449,8 +2437,6 @@ Partial Class DeepMainElegant
         Me.PopupMenu135.Items.AddRange(New System.Windows.Forms.Control() {Me.BTN_SCODES_GEN_CALTRANS_12b, Me.BTN_SCODES_GEN_CALTRANS_12_MOD_B, Me.BTN_CALTRANS_2019_8TH, Me.BTN_CALTRANS_2019_8TH_ABUTMENTS, Me.Separator190, Me.TOG_UseAxialFSgeotechForOpt, Me.TOG_FS_HYD_WalLEmbed, Me.BTN_FS_ROT_ADVANCED, Me.BTN_INCL_PASS_FITTED_FROM_OTHER_DS, Me.BTN_SCODES_GEN_CALTRANS_12, Me.BTN_SCODES_GEN_CALTRANS_12_MOD, Me.BTN_CALTRANS_SETTINGS})
         Me.PopupMenu137.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_CAP_PILE_R_NotVisib, Me.TOG_CAP_PILE_R_Total, Me.TOG_CAP_PILE_R_XY, Me.TOG_CAP_PILE_R_X, Me.TOG_CAP_PILE_R_Y, Me.TOG_CAP_PILE_R_LocalXY, Me.TOG_ShowPileXDirection, Me.TOG_CAP_PILE_R_Z, Me.BTN_EditStrutPressLevels3D, Me.BTN_ImportBoringsAI, Me.TOG_PILERES_LOCAL_REACT})
         Me.ApplicationMenuRightPanePopupMenu1.Items.AddRange(New System.Windows.Forms.Control() {Me.ButtonSaveAs_, Me.SaveAsVersion2007_, Me.SaveAsVersion2006_, Me.BTN_SaveAsVersion2012, Me.BTN_SaveAsVersion2011_1})
-        Me.BTN_SaveAsVersion2012.Tag = "12"
-        Me.BTN_SaveAsVersion2011_1.Tag = "11"
         Me.Panel21.Controls.AddRange(New System.Windows.Forms.Control() {Me.Panel9})
         Me.PopupMenu55.Items.AddRange(New System.Windows.Forms.Control() {Me.Separator67, Me.Separator68, Me.Separator69, Me.Separator70})
         Me.PopupMenu56.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_ADD_RAKER_PILE})
