@@ -138,7 +138,7 @@ Public Class FormHandlersTests
                 ' a bad value keeps the focus and shows the error, as the sibling boxes do
                 Dim bad = M(f, "TXT_IxxSP")
                 Assert.False(Enter(bad, "abc"))
-                Assert.NotEqual("", ErrorText(f, bad))
+                Assert.Equal("Enter a numeric value", ErrorText(f, bad))
                 Dim sheet = M(f, "CBX_SheetPileA")
                 Assert.False(Enter(sheet, " "))
                 Assert.Equal("This is a required field", ErrorText(f, sheet))
@@ -176,6 +176,27 @@ Public Class FormHandlersTests
             M(f, "CBX_KnownSoil").SelectedIndex = 3
             Assert.Equal(3, CInt(S.KnownSoilType))
             Assert.Empty(Boxes)
+        Finally
+            f.Close()
+            f.Dispose()
+            closer.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub RockValuesOfTheSoilShowAgainWhenTheFormIsOpened()
+        Dim S = MOD_3D_Project.Project3D.Soils(1)
+        S.RQD = 75 : S.Krm = 0.0005 : S.RockQu = 40 : S.Rock_JointsOpen = True : S.qBearingULT = 900
+        Dim closer = CloseMessageBoxes()
+        Dim f As New SoilData(0, 1, False)
+        f.Show()
+        Try
+            Assert.Equal({"75", "0.0005", "40", "900"}, {"TXT_RQD", "TXT_Krm", "TXT_RockQu", "TXT_qBearingULT"}.Select(Function(n) CStr(M(f, n).Text)))
+            Assert.True(M(f, "CHK_JointsOpen").Checked)
+            ' a Tab through the box keeps the value
+            Dim rqd = M(f, "TXT_RQD")
+            Assert.True(Enter(rqd, rqd.Text))
+            Assert.Equal(75.0, CDbl(M(f, "MySoils")(1).RQD))
         Finally
             f.Close()
             f.Dispose()

@@ -14,7 +14,7 @@ Partial Public Class FRM_Wall
             TXT_TfSheet.Validating, TXT_TwSP.Validating, TXT_TwSheet.Validating, TXT_bSheet.Validating, _
             TXT_hSheet.Validating, TXT_kSP.Validating, TXT_tfSP.Validating
         Try
-            ValidatePositiveNumber(sender.text)
+            ValidatePositiveNumber(sender)
         Catch ex As Exception
             e.Cancel = True
             ErrorProvider1.SetError(sender, ex.Message)

@@ -354,11 +354,11 @@ Partial Class SoilData
             GRB_HoekBrown.Visible = True
             GRB_CLAYS_FCV.Visible = False
         End Select
-        GroupBox15.Visible = Not (GRB_HoekBrown.Visible)
         GRB_CLAYS_FCV.Visible = False
       Else
         GRB_HoekBrown.Visible = False
       End If
+      GroupBox15.Visible = Not (GRB_HoekBrown.Visible)
     End Sub
 
     Public Sub Form_loading(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load

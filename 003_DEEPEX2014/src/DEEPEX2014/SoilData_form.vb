@@ -157,6 +157,11 @@ Partial Public Class SoilData
         CBX_RockStrengthType.SelectedIndex = MySoils(n).RockStrengthModel
 
         UpdateHoekBrownOpts(MySoils(n))
+        TXT_RockQu.Text = MySoils(n).RockQu
+        TXT_RQD.Text = MySoils(n).RQD
+        TXT_Krm.Text = MySoils(n).Krm
+        CHK_JointsOpen.Checked = MySoils(n).Rock_JointsOpen
+        TXT_qBearingULT.Text = MySoils(n).qBearingULT
 
         CBX_Anisotropy.SelectedIndex = MySoils(n).AnisotropyModel
         CHK_UseUnsat.Checked = MySoils(n).HasUnsatParameters

@@ -717,7 +717,7 @@ Partial Class SoilData
         Me.BTN_UnsatEdit.Size = New System.Drawing.Size(119, 20)
         Me.BTN_UnsatEdit.TabIndex = 51
         Me.BTN_UnsatEdit.Text = "Edit Parameters"
-        Me.BTN_UnsatEdit.Visible = False
+        Me.BTN_UnsatEdit.Enabled = False
         '
         'GRB_ANISOTROPIC
         '
@@ -740,7 +740,6 @@ Partial Class SoilData
         Me.BTN_ANISOTROPY.Size = New System.Drawing.Size(119, 20)
         Me.BTN_ANISOTROPY.TabIndex = 50
         Me.BTN_ANISOTROPY.Text = "Options"
-        Me.BTN_ANISOTROPY.Visible = False
         '
         'CBX_Anisotropy
         '
@@ -851,7 +850,7 @@ Partial Class SoilData
         Me.GRB_HoekBrown.Controls.Add(Me.TXT_HB_D)
         Me.GRB_HoekBrown.Controls.Add(Me.Label26v)
         Me.GRB_HoekBrown.Controls.Add(Me.TXT_HB_GSI)
-        Me.GRB_HoekBrown.Location = New System.Drawing.Point(124, 130)
+        Me.GRB_HoekBrown.Location = New System.Drawing.Point(3, 16)
         Me.GRB_HoekBrown.Name = "GRB_HoekBrown"
         Me.GRB_HoekBrown.Size = New System.Drawing.Size(342, 103)
         Me.GRB_HoekBrown.TabIndex = 73
