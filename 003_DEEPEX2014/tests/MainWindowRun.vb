@@ -15,6 +15,7 @@ Module MainWindowRun
     Private WithEvents Probe As New Timer With {.Interval = 1000}
     Private Const WindowWidth = 1280
     Private Answer As Threading.Timer
+    Private Closing As Boolean
 
     <STAThread()>
     Sub Main()
@@ -134,26 +135,27 @@ Module MainWindowRun
         Console.WriteLine("TAGS supportmoments={0} steelcode={1}", CInt(DS.Staging(0).S(DS.StageCur).GravityWallSupportMoments),
                           MOD_3D_Project.Project3D.DesignSections(0).SteelCodeIndex)
         AddHandler W.FormClosed, Sub() Console.WriteLine("MAINWINDOW closed")
-        ' The window shows itself modally: a dialog result ends it. (Mono's Close validates every
-        ' control of the window, where Windows validates only the active one.)
-        W.DialogResult = DialogResult.Cancel
+        ' closed as its close box and File > Exit close it; each question it asks then is printed
+        Closing = True
+        W.Close()
     End Sub
 
     ''' <summary>No, as a user leaving a new project without saving it (or keeping an option to the stage shown).</summary>
     Private Sub AnswerSaveQuestion()
         For Each F In Application.OpenForms.Cast(Of Form)().Where(Function(M) M.Visible AndAlso M.GetType().Name = "MessageBoxForm").ToList()
+            If Closing Then Console.WriteLine("CLOSINGQUESTION " & F.Text)
             Descendants(F).OfType(Of Button)().First(Function(B) B.Text.Replace("&", "") = "No").PerformClick()
         Next
     End Sub
 
     ''' <summary>
-    ''' The ids that part 003's sources read with Reports.lstr as literals (lstr(5000), lstr("Str314")), taken
+    ''' The ids that part 003's sources read with Reports.lstr as literals (lstr(5000), Lstr(5093), lstr("Str314")), taken
     ''' from the sources beside the test project; the monitoring part's SiteMasterLangFile.lstr reads a file
     ''' of its own.
     ''' </summary>
     Private Function IdsTheSourcesRead() As SortedSet(Of Integer)
         Dim Src = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "src"))
-        Dim Read As New Text.RegularExpressions.Regex("(?<!SiteMasterLangFile\.)\blstr\(\s*(?:""Str)?(\d+)""?\s*\)")
+        Dim Read As New Text.RegularExpressions.Regex("(?<!SiteMasterLangFile\.)\blstr\(\s*(?:""Str)?(\d+)""?\s*\)", Text.RegularExpressions.RegexOptions.IgnoreCase)
         Dim Ids As New SortedSet(Of Integer)
         For Each F In IO.Directory.GetFiles(Src, "*.vb", IO.SearchOption.AllDirectories)
             For Each L In IO.File.ReadLines(F).Where(Function(Line) Not Line.TrimStart().StartsWith("'"))

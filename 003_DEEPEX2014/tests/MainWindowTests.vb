@@ -66,6 +66,8 @@ Public Class MainWindowTests
         ' the US LRFD code mode's steel code ASCE7_22_3A = 36)
         Assert.Contains("TAGS supportmoments=2 steelcode=36", Output)
         Assert.Contains("MAINWINDOW closed", Output)
+        ' closing asks only whether to save the project, not the hidden boxes' apply-to-all-stages questions
+        Assert.Equal({"CLOSINGQUESTION Exit"}, Output.Split({vbLf}, StringSplitOptions.None).Where(Function(L) L.StartsWith("CLOSINGQUESTION")).Select(Function(L) L.Trim()).ToArray())
         Assert.Equal(0, Run.Value.Item3)
     End Sub
 

@@ -462,6 +462,15 @@ Partial Public Class DeepMainElegant
     End Sub
 
     ''' <summary>
+    ''' Mono's Close validates every control of the window, the hidden ones too (whose Validated
+    ''' handlers then ask to apply their setting to all stages), where Windows validates only the
+    ''' active control: the close validates the active control, as on Windows.
+    ''' </summary>
+    Public Overrides Function ValidateChildren() As Boolean
+        Return Validate()
+    End Function
+
+    ''' <summary>
     ''' The log is closed first, before the prompt can cancel or end this handler.
     ''' </summary>
     Private Sub Me_Close(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
