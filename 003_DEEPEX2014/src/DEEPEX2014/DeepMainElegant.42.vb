@@ -464,7 +464,8 @@ Partial Public Class DeepMainElegant
     ''' <summary>
     ''' Mono's Close validates every control of the window, the hidden ones too (whose Validated
     ''' handlers then ask to apply their setting to all stages), where Windows validates only the
-    ''' active control: the close validates the active control, as on Windows.
+    ''' active control: the close validates the active control, as on Windows (Mono's Validate
+    ''' is not implemented and validates none).
     ''' </summary>
     Public Overrides Function ValidateChildren() As Boolean
         Return Validate()
