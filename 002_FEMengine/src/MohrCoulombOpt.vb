@@ -348,6 +348,32 @@ Public Class MohrCoulombOpt
         Return If(IsYielded, ReturnType, 0)
     End Function
 
+    ''' <summary>
+    ''' Mobilised over available strength of the committed stress, (s1 - s3) over the (s1 - s3) at
+    ''' which YieldF is 0 for the same pair: 1 on the surface and beyond the apex. MC, c = 0,
+    ''' phi = 30: s1 = -100, s3 = -300 give 200 / (400 x 0.5) = 1.
+    ''' </summary>
+    Public Overrides Function DistanceToFailure()
+        Dim st() As Double = PrincipalStresses()
+        Dim available As Double = (st(0) - st(2)) - YieldF(st(0), st(2))
+        If available <= 0 Then Return 1.0
+        ' a point returned to the surface lies on it within rounding
+        Return Math.Min(1.0, (st(0) - st(2)) / available)
+    End Function
+    ''' <summary>
+    ''' Lode angle of the committed stress in radians, -pi/6 to pi/6, from s1 &gt;= s2 &gt;= s3:
+    ''' +pi/6 where s2 = s1 (s = (-100, 0, 0) gives +pi/6, as SmoothSoilHardening's calcThetaLode).
+    ''' </summary>
+    Public Overrides Function LodeAngle()
+        Dim st() As Double = PrincipalStresses()
+        If st(0) = st(2) Then Return 0.0
+        Return Math.Atan((2 * st(1) - st(0) - st(2)) / (Math.Sqrt(3) * (st(0) - st(2))))
+    End Function
+    Private Function PrincipalStresses() As Double()
+        Dim ev = DenseMatrix.OfArray(New Double(,) {{stot(0), stot(3), stot(5)}, {stot(3), stot(1), stot(4)}, {stot(5), stot(4), stot(2)}}).Evd(Symmetricity.Symmetric).EigenValues
+        Return {ev(2).Real, ev(1).Real, ev(0).Real}
+    End Function
+
     Public Overrides Function getstressStrainState()
         Dim s As String = ""
         For j = 0 To 5

@@ -141,9 +141,13 @@ Public Class TriangleQuadratic
     End Function
 
 #Region "loads"
+    ''' <summary>
+    ''' Each BodyLoad line of the stage adds to the body force, cleared at the stage's start: part 003
+    ''' writes the weight, and for a pseudostatic seismic stage the inertia in a second line.
+    ''' </summary>
     Public Overrides Sub editExternalBodyForces(ByVal bx As Double, ByVal by As Double)
-        Me.bx = bx
-        Me.by = by
+        Me.bx += bx
+        Me.by += by
         hasBodyForce = True
     End Sub
     ''' <summary>
@@ -262,6 +266,16 @@ Public Class TriangleQuadratic
     End Function
     Public Overrides Function StateLocation()
         Return laws(0).StateLocation & " " & laws(1).StateLocation & " " & laws(2).StateLocation
+    End Function
+    ''' <summary>
+    ''' The Lode angle and the failure ratio of the three points' laws, in the stresses' order, as part
+    ''' 003 reads them (the element number, then one value per point).
+    ''' </summary>
+    Public Overrides Function lodeAngle()
+        Return laws(0).LodeAngle & " " & laws(1).LodeAngle & " " & laws(2).LodeAngle
+    End Function
+    Public Overrides Function failureRatio()
+        Return laws(0).DistanceToFailure & " " & laws(1).DistanceToFailure & " " & laws(2).DistanceToFailure
     End Function
     Public Overrides Function returnForceContributiontoDOF(nodeid As Integer, dofid As Integer) As Double
         If Not isElementOn Then Return 0

@@ -158,9 +158,9 @@ Partial Class systematicInteractor
             line = oSr.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
             If triList(i).active Then
                 If line.GetUpperBound(0) = 3 Then
-                    triList(i).lodeAngle(0) = line(1)
-                    triList(i).lodeAngle(1) = line(2)
-                    triList(i).lodeAngle(2) = line(3)
+                    triList(i).failRatio(0) = line(1)
+                    triList(i).failRatio(1) = line(2)
+                    triList(i).failRatio(2) = line(3)
 
                     'Trial weighted method
                     triList(i).extrapolateInNodesFailureratio()
