@@ -13,7 +13,7 @@ Public Class FEM2DAnalysisTests
     ''' second stage that digs the right side cut deep; the water stands at the cut, the wall is in
     ''' from the first stage. setSoils sets the soils before the section is analysed with FEM.
     ''' </summary>
-    Private Function AnalyseNewProjectWithACut(metric As Boolean, cut As Double, setSoils As Action) As MOD_DesignSectionClass.DesignSection
+    Private Function AnalyseNewProjectWithACut(metric As Boolean, cut As Double, setSoils As Action, Optional setStages As Action(Of MOD_DesignSectionClass.DesignSection) = Nothing) As MOD_DesignSectionClass.DesignSection
         ' The program's start: its folder (the development layout: the program in <folder>\bin),
         ' its temporary folders (redirected to a fresh folder by usertempfolder.txt), gmsh copied to
         ' the temporary GMSH folder, the unit conversions and default codes, then File > New's
@@ -72,6 +72,7 @@ Public Class FEM2DAnalysisTests
             st.Water.Z = -cut
             st.Water.Zexc = -cut
         Next
+        If setStages IsNot Nothing Then setStages(DS)
         DS.ExamineWallBottomAndModelDimensions(Project3D)
         DS.PassWallInstanceToResultsAllWalls(Project3D)
         DS.SetStageWallActivations()
@@ -143,6 +144,50 @@ Public Class FEM2DAnalysisTests
         Assert.Contains(" 0.2 ", IO.File.ReadAllLines(model & "/materials.txt").First(Function(l) l.StartsWith("MohrCoulombOpt")))
         Dim joint = IO.File.ReadAllLines(model & "/elements.txt").First(Function(l) l.StartsWith("ZeroThickInterface")).Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
         Assert.Equal(0.01, CDbl(joint(9)), 6)
+    End Sub
+    <Fact>
+    Public Sub SoilTrianglesOfTheEngineAreReadBackWithTheirFailureRatios()
+        ' The FEM results view's read-back of the cut stage (CreatePostProcessTriangles): the
+        ' engine's six-node triangles write their Lode angle and failure ratio per point, so the
+        ' soil triangles stay active with their stresses, and the failure ratio lands in failRatio.
+        Dim DS = AnalyseNewProjectWithACut(False, 10, Sub()
+                                                      End Sub)
+        Dim tris As List(Of ResultTriangle) = DS.femInteractorSYS.CreatePostProcessTriangles(DS.FEMgetRegultsFolder(0), 0, 1, DS)
+        Dim active = tris.Where(Function(t) t.active).ToList()
+        Assert.True(active.Count > tris.Count / 2, active.Count & " of " & tris.Count & " active")
+        Assert.All(active, Sub(t) Assert.True(t.failRatio.All(Function(f) f >= 0 AndAlso f <= 1), String.Join(" ", t.failRatio)))
+        ' Far from the wall and deep, the soil keeps its K0 state (K0 0.5, phi 30, c 0, 120 pcf,
+        ' water at -10 ft): by hand S'v = 0.12 x 10 + (0.12 - 0.0624) (-10 - z) ksf and the failure
+        ' ratio (1 - K0) / (1 + K0) / sin(phi) = 0.667.
+        Dim far = active.Where(Function(t) t.gaussPoint.X < -60 AndAlso t.gaussPoint.Y < -50).ToList()
+        Assert.NotEmpty(far)
+        For Each t In far
+            Dim sv = 1.2 + 0.0576 * (-10 - t.gaussPoint.Y)
+            Assert.InRange(-t.Szz(3), sv - 0.1, sv + 0.1)
+            Assert.InRange(t.failRatio(3), 0.62, 0.72)
+        Next
+    End Sub
+    <Fact>
+    Public Sub ASeismicStageByThePseudostaticMethodPushesTheSoilWithKhTimesItsWeight()
+        ' No cut: the second stage differs from the first by seismic only (kh 0.1, pseudostatic).
+        ' Its weight and inertia go to the engine as two BodyLoad lines per element, which add: the
+        ' vertical reactions stay, the horizontal ones change by -kh times the weight of the active
+        ' soil elements (by hand, their area times unit weight; the engine's reactions leave out the
+        ' share of the body force that lands on the supported nodes themselves, 7 % here), and the
+        ' wall moves toward +x.
+        Dim DS = AnalyseNewProjectWithACut(False, 0, Sub()
+                                                     End Sub, Sub(D)
+                                                                  D.Staging(0).S(1).EQ_Use = True
+                                                                  D.Staging(0).S(1).EQ_ax = 0.1
+                                                                  D.Staging(0).S(1).EQ_ay = 0
+                                                              End Sub)
+        Assert.All(DS.Staging(0).S, Sub(s) Assert.True(s.FEM_IsCalculated AndAlso s.FEM_ResultsAvailable))
+        Dim weight = DS.femInteractorSYS.SoilElements.Where(Function(e) e.active).Sum(Function(e) Math.Abs(e.wy) * Math.Abs((e.N2.x - e.N1.x) * (e.N3.y - e.N1.y) - (e.N3.x - e.N1.x) * (e.N2.y - e.N1.y)) / 2)
+        Dim r = Function(n As Integer, dof As Integer) IO.File.ReadAllLines(DS.FEMgetRegultsFolder(0).Replace("\", "/") & "/OUTreactions" & n & ".txt").Sum(Function(l) CDbl(l.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)(dof)))
+        Assert.InRange(r(2, 2) - r(1, 2), -0.01 * r(1, 2), 0.01 * r(1, 2))
+        Assert.InRange(r(2, 1) - r(1, 1), -0.1 * weight, -0.1 * weight * 0.9)
+        Dim dx = DS.Staging(0).Wres.dx
+        Assert.True(dx(0, 1) > dx(0, 0), "wall top dx " & dx(0, 0) & " " & dx(0, 1))
     End Sub
     <Fact>
     Public Sub CustomLayerLinesWithTheirOCRUnsetGiveTheGreenfieldKoOfTheirSoil()
