@@ -55,6 +55,20 @@ namespace Elegant.Ui
         }
         public Image DefaultSmallImage { get => SmallImages.GetImage(RibbonGroupState.Normal); set => SmallImages.SetImage(RibbonGroupState.Normal, value); }
         public Image DefaultLargeImage { get => LargeImages.GetImage(RibbonGroupState.Normal); set => LargeImages.SetImage(RibbonGroupState.Normal, value); }
+        // Mono's Button draws only the lines of its text that fit whole within 4 px of its edges (none in the designer's
+        // 20 px buttons, a line of the default font being 14 here; three of four in the 61 px "Reset Current Project
+        // Engineer"): where the text needs more, it is drawn here on the button's face, clipped to the button.
+        protected override void OnPaint(WF.PaintEventArgs e)
+        {
+            base.OnPaint(e);
+            var face = Rectangle.Inflate(ClientRectangle, -2, -2);
+            var wrap = WF.TextFormatFlags.WordBreak;
+            if (WF.TextRenderer.MeasureText(Text, Font, new Size(face.Width, int.MaxValue), wrap).Height <= ClientSize.Height - 8) return;
+            int a = (int)TextAlign;
+            var f = (a & 0x444) != 0 ? WF.TextFormatFlags.Right : (a & 0x111) != 0 ? WF.TextFormatFlags.Left : WF.TextFormatFlags.HorizontalCenter;
+            if (Image == null) using (var b = new SolidBrush(BackColor)) e.Graphics.FillRectangle(b, face);
+            WF.TextRenderer.DrawText(e.Graphics, Text, Font, face, Enabled ? ForeColor : SystemColors.GrayText, f | WF.TextFormatFlags.VerticalCenter | wrap);
+        }
     }
 
     public class ToggleButton : WF.CheckBox, ToggleButtonBase
@@ -147,6 +161,7 @@ namespace Elegant.Ui
             base.SetBoundsCore(r.X, r.Y, r.Width, r.Height, specified | WF.BoundsSpecified.All);
             side.Place();
         }
+        protected override void ScaleCore(float dx, float dy) { if (!side.Scale(dx, dy)) base.ScaleCore(dx, dy); }
         public string Id { get; set; }
         public string KeyTip { get; set; }
         public string InformativenessMinimumLevel { get; set; }
@@ -217,13 +232,14 @@ namespace Elegant.Ui
             base.SetBoundsCore(r.X, r.Y, r.Width, r.Height, specified | WF.BoundsSpecified.All);
             side.Place();
         }
+        protected override void ScaleCore(float dx, float dy) { if (!side.Scale(dx, dy)) base.ScaleCore(dx, dy); }
         public string Id { get; set; }
         public string KeyTip { get; set; }
         public bool Editable { get; set; } = true;
         public WF.HorizontalAlignment TextAlign { get; set; }
         public string LabelAreaWidthTemplate { get; set; }
         public string InformativenessMinimumLevel { get; set; }
-        public string InformativenessFixedLevel { get; set; }
+        public string InformativenessFixedLevel { get => side.Level; set => side.Level = value; }
         ScreenTip screenTip;
         public ScreenTip ScreenTip => screenTip ?? (screenTip = new ScreenTip(this));
         ControlImages large, small;
@@ -245,6 +261,7 @@ namespace Elegant.Ui
             base.SetBoundsCore(r.X, r.Y, r.Width, r.Height, specified | WF.BoundsSpecified.All);
             side.Place();
         }
+        protected override void ScaleCore(float dx, float dy) { if (!side.Scale(dx, dy)) base.ScaleCore(dx, dy); }
         public string Id { get; set; }
         public FontStyle BannerTextStyle { get; set; }
         public Image EditorImage { get; set; }

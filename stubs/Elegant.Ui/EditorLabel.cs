@@ -13,6 +13,7 @@ namespace Elegant.Ui
         Rectangle outer;
         string text;
         int editorWidth;
+        string level;
         internal bool Applying;
 
         internal EditorLabel(WF.Control editor)
@@ -25,7 +26,9 @@ namespace Elegant.Ui
 
         internal string Text { get => text; set { text = value; Reapply(); } }
         internal int EditorWidth { get => editorWidth; set { editorWidth = value; Reapply(); } }
-        bool Active => !string.IsNullOrEmpty(text) && editorWidth > 0 && outer.Width > editorWidth && editor.Dock == WF.DockStyle.None;
+        // a fixed informativeness level without a label (ComboBoxInformativenessLevel:ComboBox) shows the editor alone
+        internal string Level { get => level; set { level = value; Reapply(); } }
+        bool Active => !string.IsNullOrEmpty(text) && (level == null || level.EndsWith("WithLabel")) && editorWidth > 0 && outer.Width > editorWidth && editor.Dock == WF.DockStyle.None;
 
         /// <summary>The bounds the editor takes when the whole control is asked to take r.</summary>
         internal Rectangle Inner(Rectangle r)
@@ -33,6 +36,17 @@ namespace Elegant.Ui
             if (Active && r.Width == editorWidth) r = new Rectangle(r.X - (outer.Width - editorWidth), r.Y, outer.Width, r.Height); // a move keeps the label
             outer = r;
             return Active ? new Rectangle(r.Right - editorWidth, r.Y, editorWidth, r.Height) : r;
+        }
+
+        /// <summary>Mono scales a form for its font (AutoScaleBaseSize) through ScaleCore, which takes the editor's bounds
+        /// for the whole control and so narrows the label: the whole control and the editor's width are scaled instead.</summary>
+        internal bool Scale(float dx, float dy)
+        {
+            if (!Active) return false;
+            editorWidth = (int)System.Math.Round(editorWidth * dx);
+            outer = new Rectangle((int)System.Math.Round(outer.X * dx), (int)System.Math.Round(outer.Y * dy), (int)System.Math.Round(outer.Width * dx), outer.Height);
+            Reapply();
+            return true;
         }
 
         void Reapply()
