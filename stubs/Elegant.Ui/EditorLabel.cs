@@ -61,7 +61,7 @@ namespace Elegant.Ui
         internal void Place()
         {
             if (!Active || editor.Parent == null) { if (label != null) label.Visible = false; return; }
-            if (label == null) label = new WF.Label { AutoSize = false, TextAlign = ContentAlignment.MiddleLeft };
+            if (label == null) label = new SideLabel { Editor = editor, AutoSize = false, TextAlign = ContentAlignment.MiddleLeft };
             if (label.Parent != editor.Parent) editor.Parent.Controls.Add(label);
             label.Text = text;
             label.Font = editor.Font;
@@ -70,4 +70,7 @@ namespace Elegant.Ui
             label.Enabled = editor.Enabled;
         }
     }
+
+    /// <summary>The label of an input control, beside it in its parent (a ribbon group takes the two as one item).</summary>
+    internal sealed class SideLabel : WF.Label { internal WF.Control Editor; }
 }

@@ -146,14 +146,18 @@ namespace Elegant.Ui
         int Arrange(bool apply, int x0)
         {
             int h = Math.Max(20, Height - CaptionHeight - 4), x = x0, y = 2, colW = 0;
+            // an input box's label (LabelText) stands to its left, the two one item
+            var lead = new System.Collections.Generic.Dictionary<WF.Control, int>();
+            foreach (WF.Control c in Controls) if (c is SideLabel s && s.Visible) lead[s.Editor] = s.Width;
             for (int i = 0; i < Controls.Count; i++)
             {
                 var c = Controls[i];
-                if (c == foldButton || !c.Visible) continue;
+                if (c == foldButton || !c.Visible || c is SideLabel) continue;
+                lead.TryGetValue(c, out int l);
                 if (y > 2 && y + c.Height > h) { x += colW + 3; y = 2; colW = 0; }
-                if (apply) c.Location = new Point(x, y);
+                if (apply) c.Location = new Point(x + l, y);
                 y += c.Height + 1;
-                colW = Math.Max(colW, c.Width);
+                colW = Math.Max(colW, l + c.Width);
             }
             return Math.Max(x + colW + 3, TextRenderer(Text) + 8);
         }
@@ -180,7 +184,7 @@ namespace Elegant.Ui
         {
             base.OnControlAdded(e);
             // a button or label is as wide as its caption, so that the caption is read whole
-            if (e.Control is WF.Label l) l.AutoSize = true;
+            if (e.Control is WF.Label l && !(l is SideLabel)) l.AutoSize = true;
             // a box in a ribbon group is narrow, as the library draws it
             if ((e.Control is WF.TextBoxBase || e.Control is WF.ComboBox || e.Control is WF.UpDownBase) && e.Control.Width > 80) e.Control.Width = 80;
             if (e.Control is WF.ButtonBase b) { b.AutoSize = true; b.MinimumSize = new Size(0, 23); b.MaximumSize = new Size(0, 23); }

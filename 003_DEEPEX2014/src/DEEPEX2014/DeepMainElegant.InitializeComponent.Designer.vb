@@ -94,12 +94,12 @@ Partial Class DeepMainElegant
         Me.Label10 = New Elegant.Ui.Label() With {.Name = "Label10", .Text = "Label10"}
         Me.Label15 = New Elegant.Ui.Label() With {.Name = "Label15", .Text = "Label15"}
         Me.Separator5 = New Elegant.Ui.Separator() With {.Name = "Separator5"}
-        Me.RibbonDrop_Wall1_D = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_Wall1_D", .Text = "Wall1 D"}
+        Me.RibbonDrop_Wall1_D = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_Wall1_D", .Text = "Wall 1 δ"}
         Me.RibbonDrop_Drive_FrictionMode = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_Drive_FrictionMode", .Text = "Drive FrictionMode", .Tag = "Drive FrictionMode: "}
         Me.RibbonDrop_RES_FrictionMode = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_RES_FrictionMode", .Text = "RES FrictionMode", .Tag = "RES FrictionMode: "}
         Me.RTXT_Wall1_D = New Elegant.Ui.TextBox() With {.Name = "RTXT_Wall1_D"}
         Me.Separator4 = New Elegant.Ui.Separator() With {.Name = "Separator4"}
-        Me.RibbonDrop_Wall2_D = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_Wall2_D", .Text = "Wall2 D"}
+        Me.RibbonDrop_Wall2_D = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_Wall2_D", .Text = "Wall 2 δ"}
         Me.RibbonDrop_Drive_FrictionMode2 = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_Drive_FrictionMode2", .Text = "Drive FrictionMode2", .Tag = "Drive FrictionMode2: "}
         Me.RibbonDrop_RES_FrictionMode2 = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_RES_FrictionMode2", .Text = "RES FrictionMode2", .Tag = "RES FrictionMode2: "}
         Me.RTXT_Wall2_D = New Elegant.Ui.TextBox() With {.Name = "RTXT_Wall2_D"}
@@ -163,7 +163,7 @@ Partial Class DeepMainElegant
         Me.RBTN_CONC_Code = New Elegant.Ui.DropDown() With {.Name = "RBTN_CONC_Code", .Text = "CONC Code", .Tag = "CONC Code: "}
         Me.CHK_Use_WallFS = New Elegant.Ui.CheckBox() With {.Name = "CHK_Use_WallFS", .Text = "Use WallFS"}
         Me.CHK_IncludeAxial = New Elegant.Ui.CheckBox() With {.Name = "CHK_IncludeAxial", .Text = "IncludeAxial"}
-        Me.RTXT_Wall_STR_FS = New Elegant.Ui.TextBox() With {.Name = "RTXT_Wall_STR_FS"}
+        Me.RTXT_Wall_STR_FS = New Elegant.Ui.TextBox() With {.Name = "RTXT_Wall_STR_FS", .LabelText = "Wall FS", .TextEditorWidth = 50, .Size = New System.Drawing.Size(105, 20)}
         Me.RBTN_OptimizeOptions = New Elegant.Ui.Button() With {.Name = "RBTN_OptimizeOptions", .Text = "OptimizeOptions"}
         Me.CHK_Optimize_Supports = New Elegant.Ui.CheckBox() With {.Name = "CHK_Optimize_Supports", .Text = "Optimize Supports"}
         Me.CHK_Optimize_Wall = New Elegant.Ui.CheckBox() With {.Name = "CHK_Optimize_Wall", .Text = "Optimize Wall"}
@@ -358,13 +358,13 @@ Partial Class DeepMainElegant
         Me.RBTM_RES_KpDivide = New Elegant.Ui.Button() With {.Name = "RBTM_RES_KpDivide", .Text = "RES KpDivide"}
         Me.RBTM_Analysis_Both = New Elegant.Ui.Button() With {.Name = "RBTM_Analysis_Both", .Text = "Analysis Both"}
         Me.PopupMenu17 = New Elegant.Ui.PopupMenu()
-        Me.RBTM_WALL1_D_No = New Elegant.Ui.Button() With {.Name = "RBTM_WALL1_D_No", .Text = "WALL1 D No"}
-        Me.RBTM_WALL1_D_PerCent = New Elegant.Ui.Button() With {.Name = "RBTM_WALL1_D_PerCent", .Text = "WALL1 D PerCent"}
-        Me.RBTM_WALL1_D_SetD = New Elegant.Ui.Button() With {.Name = "RBTM_WALL1_D_SetD", .Text = "WALL1 D SetD"}
+        Me.RBTM_WALL1_D_No = New Elegant.Ui.Button() With {.Name = "RBTM_WALL1_D_No", .Text = "No Friction"}
+        Me.RBTM_WALL1_D_PerCent = New Elegant.Ui.Button() With {.Name = "RBTM_WALL1_D_PerCent", .Text = "δ in % of φ"}
+        Me.RBTM_WALL1_D_SetD = New Elegant.Ui.Button() With {.Name = "RBTM_WALL1_D_SetD", .Text = "Set δ"}
         Me.PopupMenu18 = New Elegant.Ui.PopupMenu()
-        Me.RBTM_WALL2_D_No = New Elegant.Ui.Button() With {.Name = "RBTM_WALL2_D_No", .Text = "WALL2 D No"}
-        Me.RBTM_WALL2_D_PerCent = New Elegant.Ui.Button() With {.Name = "RBTM_WALL2_D_PerCent", .Text = "WALL2 D PerCent"}
-        Me.RBTM_WALL2_D_Set = New Elegant.Ui.Button() With {.Name = "RBTM_WALL2_D_Set", .Text = "WALL2 D Set"}
+        Me.RBTM_WALL2_D_No = New Elegant.Ui.Button() With {.Name = "RBTM_WALL2_D_No", .Text = "No Friction"}
+        Me.RBTM_WALL2_D_PerCent = New Elegant.Ui.Button() With {.Name = "RBTM_WALL2_D_PerCent", .Text = "δ in % of φ"}
+        Me.RBTM_WALL2_D_Set = New Elegant.Ui.Button() With {.Name = "RBTM_WALL2_D_Set", .Text = "Set δ"}
         Me.PopupMenu19 = New Elegant.Ui.PopupMenu()
         Me.RBTM_Change_Add = New Elegant.Ui.Button() With {.Name = "RBTM_Change_Add", .Text = "Change Add"}
         Me.RBTM_Change_EraseStageAll = New Elegant.Ui.Button() With {.Name = "RBTM_Change_EraseStageAll", .Text = "Change EraseStageAll"}
@@ -416,9 +416,9 @@ Partial Class DeepMainElegant
         Me.RBTN_Results_Time = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Time", .Text = "Time"}
         Me.RBTN_Results_Tables = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Tables", .Text = "Tables"}
         Me.PopupMenu24 = New Elegant.Ui.PopupMenu()
-        Me.RBTM_STR_Standard_0 = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_0", .Text = "STR Standard 0"}
-        Me.RBTM_STR_Standard_1 = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_1", .Text = "STR Standard 1"}
-        Me.RBTM_STR_Standard_2 = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_2", .Text = "STR Standard 2"}
+        Me.RBTM_STR_Standard_0 = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_0", .Text = "All (US, EUR)"}
+        Me.RBTM_STR_Standard_1 = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_1", .Text = "US Sizes"}
+        Me.RBTM_STR_Standard_2 = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_2", .Text = "EUR Sizes"}
         Me.Panel7 = New Elegant.Ui.Panel() With {.Name = "Panel7"}
         Me.LAB_W_R = New Elegant.Ui.Label() With {.Name = "LAB_W_R", .Text = "W R"}
         Me.LAB_W_C = New Elegant.Ui.Label() With {.Name = "LAB_W_C", .Text = "W C"}
@@ -650,12 +650,12 @@ Partial Class DeepMainElegant
         Me.TOG_FR_OnClays1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FR_OnClays1", .Text = "FR OnClays1"}
         Me.Separator56 = New Elegant.Ui.Separator() With {.Name = "Separator56"}
         Me.TOG_FR_OnClays2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FR_OnClays2", .Text = "FR OnClays2"}
-        Me.DROP_CF_Table = New Elegant.Ui.DropDown() With {.Name = "DROP_CF_Table", .Text = "DROP CF Table"}
+        Me.DROP_CF_Table = New Elegant.Ui.DropDown() With {.Name = "DROP_CF_Table", .Text = "Soil Table"}
         Me.PopupMenu4 = New Elegant.Ui.PopupMenu()
-        Me.TOG_CF_TAB_0 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CF_TAB_0", .Text = "CF TAB 0", .Tag = 0}
-        Me.TOG_CF_TAB_1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CF_TAB_1", .Text = "CF TAB 1", .Tag = 1}
-        Me.TOG_CF_TAB_2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CF_TAB_2", .Text = "CF TAB 2", .Tag = 2}
-        Me.TOG_CF_TAB_3 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CF_TAB_3", .Text = "CF TAB 3", .Tag = 3}
+        Me.TOG_CF_TAB_0 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CF_TAB_0", .Text = "Table Top Left", .Tag = 0}
+        Me.TOG_CF_TAB_1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CF_TAB_1", .Text = "Table Top Right", .Tag = 1}
+        Me.TOG_CF_TAB_2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CF_TAB_2", .Text = "Table Bottom Right", .Tag = 2}
+        Me.TOG_CF_TAB_3 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CF_TAB_3", .Text = "Table Bottom Left", .Tag = 3}
         Me.Separator57 = New Elegant.Ui.Separator() With {.Name = "Separator57"}
         Me.TOG_CustomResultAxisPos = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CustomResultAxisPos", .Text = "CustomResultAxisPos"}
         Me.NUM_ResultAxesZ = New Elegant.Ui.NumericUpDown() With {.Name = "NUM_ResultAxesZ", .DecimalPlaces = 3}
@@ -672,16 +672,16 @@ Partial Class DeepMainElegant
         Me.Separator62 = New Elegant.Ui.Separator() With {.Name = "Separator62"}
         Me.BTN_STRC_US_AASHTO = New Elegant.Ui.Button() With {.Name = "BTN_STRC_US_AASHTO", .Text = "STRC US AASHTO", .Tag = 4}
         Me.Separator_SlopeType = New Elegant.Ui.Separator() With {.Name = "Separator_SlopeType"}
-        Me.TOG_SLOPE_CHAR_0 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_0", .Text = "SLOPE CHAR 0", .Tag = 0}
-        Me.TOG_SLOPE_CHAR_1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_1", .Text = "SLOPE CHAR 1", .Tag = 1}
-        Me.TOG_SLOPE_CHAR_2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_2", .Text = "SLOPE CHAR 2", .Tag = 2}
-        Me.TOG_SLOPE_CHAR_3 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_3", .Text = "SLOPE CHAR 3", .Tag = 3}
-        Me.TOG_SLOPE_CHAR_4 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_4", .Text = "SLOPE CHAR 4", .Tag = 4}
-        Me.TOG_SLOPE_CHAR_5 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_5", .Text = "SLOPE CHAR 5", .Tag = 5}
+        Me.TOG_SLOPE_CHAR_0 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_0", .Text = "General", .Tag = 0}
+        Me.TOG_SLOPE_CHAR_1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_1", .Text = "Excavation", .Tag = 1}
+        Me.TOG_SLOPE_CHAR_2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_2", .Text = "Temporary", .Tag = 2}
+        Me.TOG_SLOPE_CHAR_3 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_3", .Text = "Permanent", .Tag = 3}
+        Me.TOG_SLOPE_CHAR_4 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_4", .Text = "Extreme Earthquake", .Tag = 4}
+        Me.TOG_SLOPE_CHAR_5 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_5", .Text = "Extreme Water", .Tag = 5}
         Me.Panel6 = New System.Windows.Forms.Panel() With {.Name = "Panel6", .Location = New System.Drawing.Point(3, 81)}
         Me.btnMoveUp = New Elegant.Ui.Button() With {.Name = "btnMoveUp", .Text = "MoveUp"}
         Me.btnMoveDown = New Elegant.Ui.Button() With {.Name = "btnMoveDown", .Text = "MoveDown"}
-        Me.buttonAddBlankDS = New Elegant.Ui.Button() With {.Name = "buttonAddBlankDS", .Text = "buttonAddBlankDS"}
+        Me.buttonAddBlankDS = New Elegant.Ui.Button() With {.Name = "buttonAddBlankDS", .Text = "Add Blank Section"}
         Me.BTN_VisitPellavia = New Elegant.Ui.Button() With {.Name = "BTN_VisitPellavia", .Text = "VisitPellavia", .Visible = False}
         Me.ColumnHeader2 = New System.Windows.Forms.ColumnHeader() With {.Name = "ColumnHeader2"}
         Me.ColumnHeader3 = New System.Windows.Forms.ColumnHeader() With {.Name = "ColumnHeader3"}
@@ -730,13 +730,13 @@ Partial Class DeepMainElegant
         Me.btnMaterialTimber = New Elegant.Ui.Button() With {.Name = "btnMaterialTimber", .Text = "MaterialTimber"}
         Me.DRP_ProblemType = New Elegant.Ui.DropDown() With {.Name = "DRP_ProblemType", .Text = "ProblemType"}
         Me.PopupMenu51 = New Elegant.Ui.PopupMenu()
-        Me.TOG_ProblemType_Auto = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ProblemType_Auto", .Text = "ProblemType Auto", .Tag = -1}
-        Me.TOG_ProblemType_0 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ProblemType_0", .Text = "ProblemType 0", .Tag = 0}
-        Me.TOG_ProblemType_1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ProblemType_1", .Text = "ProblemType 1", .Tag = 1}
-        Me.TOG_ProblemType_3 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ProblemType_3", .Text = "ProblemType 3", .Tag = 3}
+        Me.TOG_ProblemType_Auto = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ProblemType_Auto", .Text = "Auto drive", .Tag = -1}
+        Me.TOG_ProblemType_0 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ProblemType_0", .Text = "Facing walls", .Tag = 0}
+        Me.TOG_ProblemType_1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ProblemType_1", .Text = "Bin type walls", .Tag = 1}
+        Me.TOG_ProblemType_3 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ProblemType_3", .Text = "Excavation right", .Tag = 3}
         Me.Separator66 = New Elegant.Ui.Separator() With {.Name = "Separator66"}
         Me.BTN_LinkDS = New Elegant.Ui.Button() With {.Name = "BTN_LinkDS", .Text = "LinkDS"}
-        Me.TOG_ProblemType_2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ProblemType_2", .Text = "ProblemType 2", .Tag = 2}
+        Me.TOG_ProblemType_2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ProblemType_2", .Text = "Excavation left", .Tag = 2}
         Me.BTN_STR_MatChange2 = New Elegant.Ui.SplitButton() With {.Name = "BTN_STR_MatChange2", .Text = "STR MatChange2"}
         Me.PopupMenu52 = New Elegant.Ui.PopupMenu()
         Me.BTN_Edit_STRmatChanges = New Elegant.Ui.Button() With {.Name = "BTN_Edit_STRmatChanges", .Text = "Edit STRmatChanges"}
@@ -784,7 +784,7 @@ Partial Class DeepMainElegant
         Me.SeparatorCPT = New Elegant.Ui.Separator() With {.Name = "SeparatorCPT"}
         Me.SeparatorLoadAdvanced = New Elegant.Ui.Separator() With {.Name = "SeparatorLoadAdvanced"}
         Me.RBTN_ElasticLoadOoptions2 = New Elegant.Ui.Button() With {.Name = "RBTN_ElasticLoadOoptions2", .Text = "ElasticLoadOoptions2"}
-        Me.editEditWall1 = New Elegant.Ui.SplitButton() With {.Name = "editEditWall1", .Text = "editEditWall1"}
+        Me.editEditWall1 = New Elegant.Ui.SplitButton() With {.Name = "editEditWall1", .Text = "Edit Wall"}
         Me.PopupMenu58 = New Elegant.Ui.PopupMenu()
         Me.TOG_AddLeftWallBeam = New Elegant.Ui.ToggleButton() With {.Name = "TOG_AddLeftWallBeam", .Text = "AddLeftWallBeam"}
         Me.btnEditWall2B = New Elegant.Ui.SplitButton() With {.Name = "btnEditWall2B", .Text = "EditWall2B"}
@@ -819,7 +819,7 @@ Partial Class DeepMainElegant
         Me.BTN_OptimizeAll = New Elegant.Ui.Button() With {.Name = "BTN_OptimizeAll", .Text = "OptimizeAll"}
         Me.BTN_ImportABIM = New Elegant.Ui.Button() With {.Name = "BTN_ImportABIM", .Text = "ImportABIM"}
         Me.RBTN_Hoop_Force = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Hoop_Force", .Text = "Hoop Force"}
-        Me.RBTM_STR_Standard_4 = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_4", .Text = "STR Standard 4"}
+        Me.RBTM_STR_Standard_4 = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_4", .Text = "South Korean"}
         Me.BTN_SaveAsVersion2012 = New Elegant.Ui.Button() With {.Name = "BTN_SaveAsVersion2012", .Text = "SaveAsVersion2012", .Tag = "12"}
         Me.BTN_StageCalculations = New Elegant.Ui.Button() With {.Name = "BTN_StageCalculations", .Text = "StageCalculations"}
         Me.DRP_STAGES_DEL = New Elegant.Ui.DropDown() With {.Name = "DRP_STAGES_DEL", .Text = "STAGES DEL"}
@@ -933,7 +933,7 @@ Partial Class DeepMainElegant
         Me.TOG_THRUST_AUTO = New Elegant.Ui.ToggleButton() With {.Name = "TOG_THRUST_AUTO", .Text = "THRUST AUTO"}
         Me.TOG_THRUST_MANUAL = New Elegant.Ui.ToggleButton() With {.Name = "TOG_THRUST_MANUAL", .Text = "THRUST MANUAL"}
         Me.TOG_THRUST_USER = New Elegant.Ui.ToggleButton() With {.Name = "TOG_THRUST_USER", .Text = "THRUST USER"}
-        Me.RBTM_STR_Standard_5 = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_5", .Text = "STR Standard 5"}
+        Me.RBTM_STR_Standard_5 = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_5", .Text = "China"}
         Me.BTN_DXF2 = New Elegant.Ui.Button() With {.Name = "BTN_DXF2", .Text = "DXF2"}
         Me.BTN_TEST_ACTIVE_CUSTOM = New Elegant.Ui.Button() With {.Name = "BTN_TEST_ACTIVE_CUSTOM", .Text = "TEST ACTIVE CUSTOM"}
         Me.Separator98 = New Elegant.Ui.Separator() With {.Name = "Separator98"}
@@ -953,7 +953,7 @@ Partial Class DeepMainElegant
         Me.TOG_3D_PassWedge = New Elegant.Ui.ToggleButton() With {.Name = "TOG_3D_PassWedge", .Text = "3D PassWedge"}
         Me.Separator101 = New Elegant.Ui.Separator() With {.Name = "Separator101"}
         Me.TOG_UpdateSu = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UpdateSu", .Text = "UpdateSu"}
-        Me.TXT_ToeMinFS_CANT = New Elegant.Ui.TextBox() With {.Name = "TXT_ToeMinFS_CANT"}
+        Me.TXT_ToeMinFS_CANT = New Elegant.Ui.TextBox() With {.Name = "TXT_ToeMinFS_CANT", .LabelText = "Min FS", .TextEditorWidth = 50, .Size = New System.Drawing.Size(100, 20)}
         Me.BTN_HydWaleSections = New Elegant.Ui.Button() With {.Name = "BTN_HydWaleSections", .Text = "HydWaleSections"}
         Me.BTN_DRIVE_KaMULT = New Elegant.Ui.Button() With {.Name = "BTN_DRIVE_KaMULT", .Text = "DRIVE KaMULT"}
         Me.Separator102 = New Elegant.Ui.Separator() With {.Name = "Separator102"}
@@ -978,7 +978,7 @@ Partial Class DeepMainElegant
         Me.TOG_ShowSPT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ShowSPT", .Text = "ShowSPT"}
         Me.Separator74 = New Elegant.Ui.Separator() With {.Name = "Separator74"}
         Me.BTN_Est_FromSPT = New Elegant.Ui.Button() With {.Name = "BTN_Est_FromSPT", .Text = "Est FromSPT"}
-        Me.RBTM_STR_Standard_6 = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_6", .Text = "STR Standard 6"}
+        Me.RBTM_STR_Standard_6 = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_6", .Text = "Australia"}
         Me.TOG_FS_embed_Circ = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FS_embed_Circ", .Text = "FS embed Circ"}
         Me.BTN_Settle3D = New Elegant.Ui.Button() With {.Name = "BTN_Settle3D", .Text = "Settle3D"}
         Me.BTN_DamageSettings = New Elegant.Ui.Button() With {.Name = "BTN_DamageSettings", .Text = "DamageSettings"}
@@ -1025,7 +1025,7 @@ Partial Class DeepMainElegant
         Me.TOG_FE_DEFORMED_MESH = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FE_DEFORMED_MESH", .Text = "FE DEFORMED MESH", .Tag = FEM_Plotter.RES_DEFORMATION}
         Me.TOG_FE_YIELD_POINTS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FE_YIELD_POINTS", .Text = "FE YIELD POINTS", .Tag = FEM_Plotter.RES_YIELDEDELEMENTS}
         Me.BTN_CheckUpdates = New Elegant.Ui.Button() With {.Name = "BTN_CheckUpdates", .Text = "CheckUpdates"}
-        Me.RBTM_STR_Standard_1_CAN = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_1_CAN", .Text = "STR Standard 1 CAN"}
+        Me.RBTM_STR_Standard_1_CAN = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_1_CAN", .Text = "CAN"}
         Me.SeparatorDM = New Elegant.Ui.Separator() With {.Name = "SeparatorDM"}
         Me.BTN_ImpactLoads = New Elegant.Ui.Button() With {.Name = "BTN_ImpactLoads", .Text = "ImpactLoads"}
         Me.BTN_ViewInHoloDeepEX = New Elegant.Ui.Button() With {.Name = "BTN_ViewInHoloDeepEX", .Text = "ViewInHoloDeepEX"}
@@ -1195,8 +1195,8 @@ Partial Class DeepMainElegant
         Me.TOG_ADD_RAKER_PILE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ADD_RAKER_PILE", .Text = "ADD RAKER PILE"}
         Me.Separator135 = New Elegant.Ui.Separator() With {.Name = "Separator135"}
         Me.TOG_DAMAGE_COST_DO_NOT_PERFORM = New Elegant.Ui.CheckBox() With {.Name = "TOG_DAMAGE_COST_DO_NOT_PERFORM", .Text = "DAMAGE COST DO NOT PERFORM"}
-        Me.TXT_FS_Shaft = New Elegant.Ui.TextBox() With {.Name = "TXT_FS_Shaft"}
-        Me.TXT_FS_Bearing = New Elegant.Ui.TextBox() With {.Name = "TXT_FS_Bearing"}
+        Me.TXT_FS_Shaft = New Elegant.Ui.TextBox() With {.Name = "TXT_FS_Shaft", .LabelText = "FS Shaft", .TextEditorWidth = 50, .Size = New System.Drawing.Size(120, 20)}
+        Me.TXT_FS_Bearing = New Elegant.Ui.TextBox() With {.Name = "TXT_FS_Bearing", .LabelText = "FS Bearing", .TextEditorWidth = 50, .Size = New System.Drawing.Size(120, 20)}
         Me.Separator136 = New Elegant.Ui.Separator() With {.Name = "Separator136"}
         Me.TOG_UTL_CONTOURS_NO = New Elegant.Ui.ComboBox() With {.Name = "TOG_UTL_CONTOURS_NO"}
         Me.BTN_TUNNEL_SECTIONS = New Elegant.Ui.Button() With {.Name = "BTN_TUNNEL_SECTIONS", .Text = "TUNNEL SECTIONS"}
@@ -1972,7 +1972,7 @@ Partial Class DeepMainElegant
         Me.Panel10 = New Elegant.Ui.Panel() With {.Name = "Panel10"}
         Me.Group_UserGraphs = New Elegant.Ui.RibbonGroup() With {.Name = "Group_UserGraphs", .Text = "User graphs"}
         Me.BTN_UserGraphs = New Elegant.Ui.Button() With {.Name = "BTN_UserGraphs", .Text = "UserGraphs"}
-        Me.RBTM_STR_Standard_3 = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_3", .Text = "STR Standard 3"}
+        Me.RBTM_STR_Standard_3 = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_3", .Text = "UB System"}
         Me.Separator73 = New Elegant.Ui.Separator() With {.Name = "Separator73"}
         Me.TOG_SLP_RadiiWallBottom = New Elegant.Ui.Button() With {.Name = "TOG_SLP_RadiiWallBottom", .Text = "SLP RadiiWallBottom"}
         Me.RibbonGroup27 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup27", .Text = "Support options"}
@@ -2124,8 +2124,8 @@ Partial Class DeepMainElegant
         Me.TOG_Clough = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Clough", .Text = "Clough"}
         Me.TOG_CloughUseMod = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CloughUseMod", .Text = "CloughUseMod"}
         Me.RBTM_Water_Transient = New Elegant.Ui.Button() With {.Name = "RBTM_Water_Transient", .Text = "Water Transient"}
-        Me.RTXT_EQ_Ax = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_EQ_Ax", .DecimalPlaces = 3}
-        Me.RTXT_EQ_Az = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_EQ_Az", .DecimalPlaces = 3}
+        Me.RTXT_EQ_Ax = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_EQ_Ax", .LabelText = "Ax (g)", .TextEditorWidth = 70, .Size = New System.Drawing.Size(115, 20), .DecimalPlaces = 3}
+        Me.RTXT_EQ_Az = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_EQ_Az", .LabelText = "Az (g)", .TextEditorWidth = 70, .Size = New System.Drawing.Size(115, 20), .DecimalPlaces = 3}
         Me.TOG_Settle_Calc = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Settle_Calc", .Text = "Settle Calc"}
         Me.RibbonDrop_Drive = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_Drive", .Text = "Drive", .Tag = "Drive: "}
         Me.RibbonDrop_Resist = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_Resist", .Text = "Resist", .Tag = "Resist: "}
@@ -2210,7 +2210,7 @@ Partial Class DeepMainElegant
         Me.RibbonGroupBefRawData.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_PAR_ShowInput, Me.RBTN_PAR_ShowOutput, Me.RBTN_PAR_ShowXYE, Me.CHK_Paratie_CopyToDirectory})
         Me.RibbonGroup_Paratie_Zcut.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_UseZcut, Me.TXT_Zcut})
         Me.RGROUP_PARATIE_FS.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_UseParatieConventionalFS})
-        Me.RibbonGroupPanel_WallFriction.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonDrop_Drive_FrictionMode, Me.RibbonDrop_RES_FrictionMode, Me.RibbonDrop_Wall1_D, Me.RTXT_Wall1_D, Me.Separator4, Me.RibbonDrop_Drive_FrictionMode2, Me.RibbonDrop_RES_FrictionMode2, Me.RibbonDrop_Wall2_D, Me.RTXT_Wall2_D})
+        Me.RibbonGroupPanel_WallFriction.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonDrop_Wall1_D, Me.RTXT_Wall1_D, Me.RibbonDrop_Drive_FrictionMode, Me.RibbonDrop_RES_FrictionMode, Me.Separator4, Me.RibbonDrop_Wall2_D, Me.RTXT_Wall2_D, Me.RibbonDrop_Drive_FrictionMode2, Me.RibbonDrop_RES_FrictionMode2})
         Me.RibbonGroup53.Controls.AddRange(New System.Windows.Forms.Control() {Me.LAB_WALL1_DELTA, Me.RTXT_Wall1_Ddrive, Me.LAB_WALL2_DELTA, Me.RTXT_Wall2_Drive})
         Me.RibbonGroup6.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_DoNotPerformWallSTR, Me.TOG_HideWallElementResults, Me.TOG_ShowTiebackDims, Me.TOG_ShearStrength})
         Me.RibbonGroup29.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonDrop_SCODE, Me.LABEL_SOILCODE, Me.SPL_CodeOptions, Me.RBTN_SCODES_EDIT, Me.SPLT_EC7_2023, Me.DRP_SCODES_USACE, Me.DRP_SCODES_CALTRANS, Me.DRP_HK_CODES, Me.DRP_CODES_CAN, Me.SPLT_CN_LoadCombs})
