@@ -63,4 +63,38 @@ Public Class SoilCodeDatabaseTests
             Assert.Equal(EC7(k).UseGlobalMultiplierInParatie, S.UseGlobalMultiplierInParatie)
         Next
     End Sub
+
+    ''' <summary>
+    ''' Each tab of the form, as SCODES EDIT opens it, shows every button it holds whole, within each
+    ''' container up to the form (the generated layout put every container at (3,3), 200 x 100, so Exit
+    ''' lay outside the group that held it).
+    ''' </summary>
+    <Fact>
+    Public Sub EachTabShowsItsButtonsWhole()
+        Dim start As New FormHandlersTests()
+        Dim hidden As New List(Of String)
+        Dim tm As New Timer With {.Interval = 100}
+        AddHandler tm.Tick, Sub()
+                                Dim f = Application.OpenForms.OfType(Of FRM_SoilCodeSummary).FirstOrDefault
+                                If f Is Nothing OrElse Not f.Visible Then Return
+                                tm.Stop()
+                                Dim Tabs = CType(f.GetType.GetField("_TabControl1", BF).GetValue(f), TabControl)
+                                For t = 0 To Tabs.TabCount - 1
+                                    Tabs.SelectedIndex = t
+                                    Application.DoEvents()
+                                    For Each B In MainWindowRun.Descendants(f).OfType(Of ButtonBase).Where(Function(x) x.Visible)
+                                        Dim P = B.Parent
+                                        Do While P IsNot Nothing
+                                            If Not P.RectangleToScreen(P.ClientRectangle).Contains(B.RectangleToScreen(B.ClientRectangle)) Then hidden.Add(B.Name & " in " & P.Name) : Exit Do
+                                            P = P.Parent
+                                        Loop
+                                    Next
+                                Next
+                                f.Hide()
+                            End Sub
+        tm.Start()
+        Dim frm As New FRM_SoilCodeSummary(0, False)
+        tm.Dispose()
+        Assert.Empty(hidden)
+    End Sub
 End Class
