@@ -128,8 +128,9 @@ Partial Module MOD_RT_WALL
             Dim mYFindMin = Array_FindMin(MyRT.y)
             Dim mySTbelow As New Stage
             ' The block check runs on a copy so ST keeps its own results; only the minimum toe
-            ' factors are merged back.
+            ' factors are merged back. The copy writes its checks into the stage's report.
             ST.Copy(mySTbelow, True, True, True, True)
+            mySTbelow.MyXML = ST.MyXML
             Dim SP As New List(Of Support)
             If DS.Supports.Count > 0 Then
                 For st2 = 0 To DS.Supports.Count - 1
