@@ -167,9 +167,9 @@ Public Class ProjectData
             Project3D.DesignSections(i).ProjectInfo.Name = MyI.Name
             Project3D.DesignSections(i).MyInfo.Name = MyI.Name
             Project3D.DesignSections(i).ProjectInfo.FileNumber = MyI.FileNumber
-            Project3D.DesignSections(i).MyInfo.Name = MyI.FileNumber
+            Project3D.DesignSections(i).MyInfo.FileNumber = MyI.FileNumber
             Project3D.DesignSections(i).ProjectInfo.Engineer = MyI.Engineer
-            Project3D.DesignSections(i).MyInfo.Name = MyI.Engineer
+            Project3D.DesignSections(i).MyInfo.Engineer = MyI.Engineer
         Next
 
 
