@@ -5,13 +5,14 @@ Partial Public Class FormMainNew
     ''' <summary>
     ''' Starts a click or a drag. The middle button keeps the grabbed point for the pan in
     ''' Me_MouseRollerDrag. A left press picks the item under the cursor for Me_MouseMove and
-    ''' Me_MouseUp: with PushSelect active the items they move (SEL_T 1 to 10), with no command
+    ''' Me_MouseUp: with PushErase active (or from the Delete key) the items listed by FRM_MultipleSelect,
+    ''' which erases the one chosen, with PushSelect active the items they move (SEL_T 1 to 10), with no command
     ''' active the surfaces, water and graphs they drag (SEL_T 7, 12 to 14, 20, 21), with a drawing
     ''' command active the point it places (a slope command's own, else the command line's). The press
     ''' point is kept in Object_X/Object_Z, PointSelectX(0)/PointSelectY(0) and PosInit, and the
     ''' press timer is started. DetectMouseIsOver then opens the editor on a double click and the
     ''' context menu on a right click. The Delete key calls this with Nothing or a left click at
-    ''' MouseCur; it counts as one left click and starts no timer.
+    ''' MouseCur; it counts as one left click with PushErase and starts no timer.
     ''' </summary>
     Private Sub Me_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
         Dim SelItemChanged As Boolean
@@ -57,7 +58,21 @@ Partial Public Class FormMainNew
             DSpar = MOD_DesignSections.GetMyDSparent(Project3D.DesignSections, nSectionCur)
 
             If ButtonIsLeft And Not UserDoubleClick Then
-                If DeepCommandManager.IsActive("PushSelect") Then
+                If DeepCommandManager.IsActive("PushErase") Or UserIsPressingDeleteB Then
+                    ' Erase pressed, or the Delete key: the items under the cursor are listed
+                    ' and the one chosen is erased (the surface points are not erased, so none
+                    ' is listed). The Delete key erases as Erase does, for this one pick.
+                    Dim LST_PL(), LST_PR(), LST_L(), LST_S(), LST_SP(), LST_F(), LST_ML(), LST_PRES(), LST_TRAINS() As Integer
+                    Dim LST_TUNNELS As List(Of Integer) = Nothing, LTOP As List(Of Integer) = Nothing, LSENS As List(Of Integer) = Nothing
+                    DetectMultipleItems(LST_PL, LST_PR, LST_L, LST_S, LST_SP, LST_F, LST_ML, LST_PRES, LST_TRAINS, LST_TUNNELS, Project3D, LTOP, LSENS)
+                    If LST_L IsNot Nothing Or LST_S IsNot Nothing Or LST_SP IsNot Nothing Or LST_F IsNot Nothing Or LST_TRAINS IsNot Nothing Then
+                        Dim DeleteKeyErases As Boolean = Not DeepCommandManager.IsActive("PushErase")
+                        If DeleteKeyErases Then DeepCommandManager.PushButton("PushErase", True)
+                        Dim frmMultiple As New FRM_MultipleSelect(Nothing, Nothing, LST_L, LST_S, LST_SP, LST_F, Xcur, Zcur, nSectionCur, LST_TRAINS)
+                        If DeleteKeyErases Then DeepCommandManager.ResetAllCommand()
+                        UpdateGenTreeNow = True
+                    End If
+                ElseIf DeepCommandManager.IsActive("PushSelect") Then
                     Dim LST_PL(), LST_PR(), LST_L(), LST_S(), LST_SP(), LST_F(), LST_ML(), LST_PRES(), LST_TRAINS() As Integer
                     Dim LST_TUNNELS As List(Of Integer) = Nothing, LTOP As List(Of Integer) = Nothing, LSENS As List(Of Integer) = Nothing
                     ' Where items overlap, the first kind in this order is taken.
@@ -135,7 +150,7 @@ Partial Public Class FormMainNew
                 ' sections follow.
                 If HandleSlopeMouseEvents(Project3D.DesignSections(DSpar), nStage, UpdateParentSlopeB) Then
                     If UpdateParentSlopeB Then MOD_DesignSections.ExamineAllLinks(DSpar, Project3D.DesignSections)
-                ElseIf DeepCommandManager.IsDrawButtonPushed() And Not DeepCommandManager.IsActive("PushSelect") Then
+                ElseIf DeepCommandManager.IsDrawButtonPushed() And Not DeepCommandManager.IsActive("PushSelect") And Not DeepCommandManager.IsActive("PushErase") Then
                     ' Any other drawing command takes the clicked point as the command line takes
                     ' a typed "x z" and Enter.
                     MTXT_Command.Text = Xcur & " " & Zcur
