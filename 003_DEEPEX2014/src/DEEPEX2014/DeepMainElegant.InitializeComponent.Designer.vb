@@ -217,25 +217,25 @@ Partial Class DeepMainElegant
         Me._PanelMain = New System.Windows.Forms.Panel() With {.Name = "_PanelMain", .Dock = System.Windows.Forms.DockStyle.Fill}
         Me.SplitContainerMain = New System.Windows.Forms.SplitContainer() With {.Name = "SplitContainerMain", .Dock = System.Windows.Forms.DockStyle.Fill}
         Me.ToolStrip1 = New System.Windows.Forms.ToolStrip() With {.Name = "ToolStrip1"}
-        Me.Tool_select = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_select", .Text = "select"}
-        Me.Tool_Erase = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Erase", .Text = "Erase"}
-        Me.Tool_Split = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Split", .Text = "Split"}
-        Me.Tool_Tieback = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Tieback", .Text = "Tieback"}
-        Me.Tool_Strut = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Strut", .Text = "Strut"}
-        Me.Tool_Raker = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Raker", .Text = "Raker"}
-        Me.Tool_Slab = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Slab", .Text = "Slab"}
-        Me.Tool_FixedSupport = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_FixedSupport", .Text = "FixedSupport"}
-        Me.Tool_Spring = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Spring", .Text = "Spring"}
-        Me.Tool_Surcharge = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Surcharge", .Text = "Surcharge"}
-        Me.Tool_PointLoad = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_PointLoad", .Text = "PointLoad"}
-        Me.Tool_AddWallSurcharge = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_AddWallSurcharge", .Text = "AddWallSurcharge"}
-        Me.Tool_AddWallLineLoad = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_AddWallLineLoad", .Text = "AddWallLineLoad"}
-        Me.Tool_DrawLine = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_DrawLine", .Text = "DrawLine"}
-        Me.Tool_Footing = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Footing", .Text = "Footing"}
-        Me.Tool_AddBldg = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_AddBldg", .Text = "AddBldg"}
-        Me.Tool_Excavate = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Excavate", .Text = "Excavate"}
-        Me.Tool_Backfill = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Backfill", .Text = "Backfill"}
-        Me.Tool_AutoDesign = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_AutoDesign", .Text = "AutoDesign"}
+        Me.Tool_select = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_select", .Text = "select", .CheckOnClick = True}
+        Me.Tool_Erase = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Erase", .Text = "Erase", .CheckOnClick = True}
+        Me.Tool_Split = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Split", .Text = "Split", .CheckOnClick = True}
+        Me.Tool_Tieback = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Tieback", .Text = "Tieback", .CheckOnClick = True}
+        Me.Tool_Strut = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Strut", .Text = "Strut", .CheckOnClick = True}
+        Me.Tool_Raker = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Raker", .Text = "Raker", .CheckOnClick = True}
+        Me.Tool_Slab = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Slab", .Text = "Slab", .CheckOnClick = True}
+        Me.Tool_FixedSupport = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_FixedSupport", .Text = "FixedSupport", .CheckOnClick = True}
+        Me.Tool_Spring = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Spring", .Text = "Spring", .CheckOnClick = True}
+        Me.Tool_Surcharge = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Surcharge", .Text = "Surcharge", .CheckOnClick = True}
+        Me.Tool_PointLoad = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_PointLoad", .Text = "PointLoad", .CheckOnClick = True}
+        Me.Tool_AddWallSurcharge = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_AddWallSurcharge", .Text = "AddWallSurcharge", .CheckOnClick = True}
+        Me.Tool_AddWallLineLoad = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_AddWallLineLoad", .Text = "AddWallLineLoad", .CheckOnClick = True}
+        Me.Tool_DrawLine = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_DrawLine", .Text = "DrawLine", .CheckOnClick = True}
+        Me.Tool_Footing = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Footing", .Text = "Footing", .CheckOnClick = True}
+        Me.Tool_AddBldg = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_AddBldg", .Text = "AddBldg", .CheckOnClick = True}
+        Me.Tool_Excavate = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Excavate", .Text = "Excavate", .CheckOnClick = True}
+        Me.Tool_Backfill = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Backfill", .Text = "Backfill", .CheckOnClick = True}
+        Me.Tool_AutoDesign = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_AutoDesign", .Text = "AutoDesign", .CheckOnClick = True}
         Me.TREE_ALL = New System.Windows.Forms.TreeView() With {.Name = "TREE_ALL", .Dock = System.Windows.Forms.DockStyle.Fill}
         ' The project tree's folders, addressed by position in Update_GenTree (ModMain): roots 0-9 and their fixed sub-folders.
         Me.TREE_ALL.Nodes.AddRange(New System.Windows.Forms.TreeNode() {
@@ -769,11 +769,11 @@ Partial Class DeepMainElegant
         Me.GRB_LowerViewDraw = New System.Windows.Forms.GroupBox() With {.Name = "GRB_LowerViewDraw", .Text = "LowerViewDraw", .Location = New System.Drawing.Point(3, 3)}
         Me.TAB_TREEVIEW = New System.Windows.Forms.TabPage() With {.Name = "TAB_TREEVIEW", .Text = "TAB TREEVIEW"}
         Me.ToolStrip2 = New System.Windows.Forms.ToolStrip() With {.Name = "ToolStrip2"}
-        Me.Tool_select2 = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_select2", .Text = "select2"}
-        Me.Tool_Erase2 = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Erase2", .Text = "Erase2"}
-        Me.Tool_Split2 = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Split2", .Text = "Split2"}
-        Me.Tool_Excavate2 = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Excavate2", .Text = "Excavate2"}
-        Me.Tool_Backfill2 = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Backfill2", .Text = "Backfill2"}
+        Me.Tool_select2 = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_select2", .Text = "select2", .CheckOnClick = True}
+        Me.Tool_Erase2 = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Erase2", .Text = "Erase2", .CheckOnClick = True}
+        Me.Tool_Split2 = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Split2", .Text = "Split2", .CheckOnClick = True}
+        Me.Tool_Excavate2 = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Excavate2", .Text = "Excavate2", .CheckOnClick = True}
+        Me.Tool_Backfill2 = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Backfill2", .Text = "Backfill2", .CheckOnClick = True}
         Me.ButtonGroup9 = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroup9"}
         Me.CNTM_WallOptions = New Elegant.Ui.ContextMenu()
         Me.btn_Draw_Wall_Element_Left = New Elegant.Ui.Button() With {.Name = "btn_Draw_Wall_Element_Left", .Text = "Draw Wall Element Left"}

@@ -228,6 +228,10 @@ Partial Public Class DeepMainElegant
 
     End Sub
 
+    Private Sub Tool_EraseTool_Click(sender As Object, e As EventArgs) Handles Tool_Erase.Click, Tool_Erase2.Click
+        Call DeepCommandManager.PushButton("PushErase", sender.Checked)
+    End Sub
+
     Private Sub Tool_Split_Click(sender As Object, e As EventArgs) Handles Tool_Split.Click, Tool_Split2.Click
         Call DeepCommandManager.PushButton("PushSplit", sender.Checked)
     End Sub
