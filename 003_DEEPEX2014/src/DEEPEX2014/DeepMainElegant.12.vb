@@ -83,8 +83,10 @@ Partial Public Class DeepMainElegant
                 Select Case Ns(0)
                     Case 0
                         ' Under root 0, Ns(1) is the design section, Ns(2) the category inside it
-                        ' and Ns(3) the item. A category node with no item below it opens nothing.
+                        ' and Ns(3) the item. A category node with no item below it opens nothing;
+                        ' the design section's own node shows the section's view.
                         If Ns(1) >= 0 Then
+                            If Ns.GetUpperBound(0) = 1 Then AddNewViewForDS(Ns(1))
                             Select Case Ns(2)
                                 Case 0
                                     If Ns.GetUpperBound(0) > 2 Then SelectedTreeStageEdit(Ns(3), Project3D.DesignSections(Ns(1)), Ns(1), TREE_ALL)
