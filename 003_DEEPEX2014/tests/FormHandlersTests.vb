@@ -361,6 +361,38 @@ Public Class FormHandlersTests
     End Sub
 
     <Fact>
+    Public Sub TheDeleteKeyOverALineLoadErasesItAsEraseDoes()
+        Dim f As New FormMainNew(0)
+        Dim LL = MOD_3D_Project.Project3D.DesignSections(0).LineLoads
+        GetType(FormMainNew).GetField("Xcur", BF).SetValue(f, -15.0)
+        GetType(FormMainNew).GetField("Zcur", BF).SetValue(f, 10.0)
+        DeepCommandManager.AddCommand(New DeepCommand("PushAddPointLoad", True))
+        GetType(Control).GetMethod("OnMouseDown", BF).Invoke(f, {New MouseEventArgs(MouseButtons.Left, 1, 40, 30, 0)})
+        Dim n = LL.Count
+        GetType(FormMainNew).GetField("Zcur", BF).SetValue(f, LL(n - 1).Z(0))
+        ' the main window's Erase command, off; the user answers ERASE in the list of the items under
+        ' the cursor and Yes to its question
+        DeepCommandManager.AddCommand(New DeepCommand("PushErase", False))
+        Dim shown As New List(Of String)
+        Dim tm As New Timer With {.Interval = 100}
+        AddHandler tm.Tick, Sub()
+                                For Each w In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible).ToList
+                                    Dim b = MainWindowRun.Descendants(w).OfType(Of Button).FirstOrDefault(Function(c) c.Text.Replace("&", "") = If(TypeOf w Is FRM_MultipleSelect, "ERASE", "Yes"))
+                                    shown.Add(w.Text & ": " & String.Join(" ", MainWindowRun.Descendants(w).OfType(Of ListBox).SelectMany(Function(l) l.Items.Cast(Of Object)())))
+                                    If b Is Nothing Then w.Close() Else b.PerformClick()
+                                Next
+                            End Sub
+        tm.Start()
+        ' Delete in the empty command line, as the drawing's key handler takes it
+        GetType(FormMainNew).GetMethod("MTXT_COMMAND_KD", BF).Invoke(f, {M(f, "MTXT_Command"), New KeyEventArgs(Keys.Delete)})
+        tm.Dispose()
+        f.Dispose()
+        Assert.Equal("Available items to ERASE: Line Load " & (n - 1), shown(0))
+        Assert.Equal(n - 1, LL.Count)
+        Assert.False(DeepCommandManager.IsActive("PushErase"))
+    End Sub
+
+    <Fact>
     Public Sub AWallRightClickedInTheDrawingGoesIntoEveryStageFromItsMenu()
         ' File > New's wall is in no stage; a second stage as the Add stage command makes it. A right
         ' click on the drawn wall shows the general menu: All Stages > Activate puts it into both.

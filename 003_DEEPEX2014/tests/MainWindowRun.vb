@@ -80,6 +80,13 @@ Module MainWindowRun
                               String.Join(",", Groups.Select(Function(g) g.Text & ":" & g.Width)),
                               Groups.Select(Function(g) g.Right).DefaultIfEmpty(0).Max(), Area.Width)
         Next
+        ' the drawing's toolbar, each button clicked as a user does: those that switch a command on
+        Dim Tools = CType(W.Controls.Find("ToolStrip1", True)(0), ToolStrip).Items.OfType(Of ToolStripButton)().ToList()
+        Console.WriteLine("TOOLBAR on=" & String.Join(",", Tools.Where(Function(t)
+                                                                         t.PerformClick()
+                                                                         Return DeepCommandManager.IsDrawButtonPushed()
+                                                                     End Function).Select(Function(t) t.Text).ToList()))
+        DeepCommandManager.ResetAllCommand()
         ' the start's default project (TXTdata\Default.QUAY, the quay-wall edition's), calculated as
         ' Calc All calculates a design section: every stage, and the wall's overturning factor
         Dim DS = MOD_3D_Project.Project3D.DesignSections(0)
