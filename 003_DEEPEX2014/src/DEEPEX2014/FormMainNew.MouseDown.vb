@@ -152,8 +152,9 @@ Partial Public Class FormMainNew
                     If UpdateParentSlopeB Then MOD_DesignSections.ExamineAllLinks(DSpar, Project3D.DesignSections)
                 ElseIf DeepCommandManager.IsDrawButtonPushed() And Not DeepCommandManager.IsActive("PushSelect") And Not DeepCommandManager.IsActive("PushErase") Then
                     ' Any other drawing command takes the clicked point as the command line takes
-                    ' a typed "x z" and Enter.
-                    MTXT_Command.Text = Xcur & " " & Zcur
+                    ' a typed "x z" and Enter; a footing and a building read "x z y", and a click lies
+                    ' in the section's plane (y 0).
+                    MTXT_Command.Text = Xcur & " " & Zcur & If(DeepCommandManager.IsActive("PushAddFooting") Or DeepCommandManager.IsActive("PushAddBuilding"), " 0", "")
                     MTXT_COMMAND_KD(MTXT_Command, New KeyEventArgs(Keys.Enter))
                 End If
             End If
