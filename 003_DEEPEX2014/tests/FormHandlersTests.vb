@@ -387,4 +387,39 @@ Public Class FormHandlersTests
         host.Dispose()
         Assert.All(DS.Staging(0).S, Sub(s) Assert.True(s.BaseWallIsActive))
     End Sub
+
+    <Fact>
+    Public Sub BoringLayersTypedWithTheKeyboardLandInTheirOwnRows()
+        ' Model > EditBoring2 on the new project's boring (one layer): in the new row "-25" Tab, Tab,
+        ' "2" Enter; then "50" Tab in the next new row, which the sort puts above the -25 layer: the
+        ' cursor stays on that layer's row, so its OCR "4" lands in it. The top layer keeps OCR 1.
+        Dim P = MOD_3D_Project.Project3D
+        OpenDialog("LayerData",
+            Sub(f)
+                Dim g As DataGridView = M(f, "DGV")
+                Dim Key = Sub(k As Keys)
+                              GetType(DataGridView).GetMethod("ProcessDialogKey", BF).Invoke(g, {k})
+                              Application.DoEvents()
+                          End Sub
+                Dim Type = Sub(text As String, k As Keys)
+                               g.BeginEdit(True)
+                               g.EditingControl.Text = text
+                               Key(k)
+                           End Sub
+                g.Focus()
+                g.CurrentCell = g(0, g.NewRowIndex)
+                Application.DoEvents()
+                Type("-25", Keys.Tab)
+                Key(Keys.Tab)
+                Type("2", Keys.Enter)
+                g.CurrentCell = g(0, g.NewRowIndex)
+                Application.DoEvents()
+                Type("50", Keys.Tab)
+                Assert.Equal(New Drawing.Point(1, 1), g.CurrentCellAddress)
+                Key(Keys.Tab)
+                Type("4", Keys.Enter)
+                Dim rows = Enumerable.Range(0, 3).Select(Function(r) g(0, r).Value & "/" & g(2, r).Value)
+                Assert.Equal({P.Borings(1).MyLayers(1).EL & "/1", "50/4", "-25/2"}, rows)
+            End Sub, P.DesignSections(0).BoringIndex, 0, True, True)
+    End Sub
 End Class

@@ -31,6 +31,8 @@ Public Class LayerData : Inherits Form
     ''' instead of writing half-built rows into BorTemp.
     ''' </summary>
     Private InvokeValidateB As Boolean = False
+    ' The layer added as Mono's grid entered its new row, until a value of its row is typed.
+    Private MyAddedLayer As SoilLayer
 #End Region
 
 #Region "constructors"
@@ -1081,6 +1083,7 @@ Public Class LayerData : Inherits Form
 
             i = e.ColumnIndex  ' The column index
             j = e.RowIndex
+            If BorTemp(b).MyLayers(j + 1) Is MyAddedLayer Then MyAddedLayer = Nothing
             myNewStr = CStr(sender(i, j).Value.ToString)
             Select Case i
                 Case 0
@@ -1088,9 +1091,17 @@ Public Class LayerData : Inherits Form
 
                     BorTemp(b).MyLayers(j + 1).EL = CDbl(myNewStr)
                     ' Sorting can reorder layers, so row j may no longer be MyLayers(j + 1). The
-                    ' grid is rebuilt from the boring.
+                    ' grid is rebuilt from the boring, which puts its current cell on row 0: it is
+                    ' put back on the cell the user moved to, on the edited layer's row after the
+                    ' sort when the user stayed in its row. A new row entered as the edit ended is
+                    ' entered again, with its layer added again (the rebuilt grid makes it a row).
+                    Dim MyCell As Point = DGV.CurrentCellAddress
+                    Dim NewRowEntered As Boolean = MyCell.Y <> j AndAlso BorTemp(b).MyLayers.Remove(MyAddedLayer)
                     Call SortLayerData(BorTemp(b))
                     Update_DGV2(BorTemp(b))
+                    If MyCell.Y = j Then MyCell.Y = BorTemp(b).MyLayers.FindIndex(1, Function(L) L.EL = MyNumber1) - 1
+                    If NewRowEntered Then MyCell.Y = DGV.NewRowIndex
+                    If MyCell.X >= 0 And MyCell.Y < DGV.Rows.Count Then DGV.CurrentCell = DGV(MyCell.X, MyCell.Y)
                 Case 1
                     ' Names are matched against the whole Project3D.Soils list, index 0 included,
                     ' and the first match wins.
@@ -1189,7 +1200,8 @@ Public Class LayerData : Inherits Form
 
         Try
 
-            BorTemp(f).MyLayers.Add(New SoilLayer)
+            MyAddedLayer = New SoilLayer
+            BorTemp(f).MyLayers.Add(MyAddedLayer)
             S = BorTemp(f).MyLayers.Count - 1
 
             BorTemp(f).MyLayers(S).EL = MyEL
@@ -1241,12 +1253,17 @@ Public Class LayerData : Inherits Form
 
         f = BoringList.SelectedIndex + 1
         S = DGV.Rows.Count
-        If S < 1 Then Exit Sub
+        If S < 1 Or InvokeValidateB Then Exit Sub
         ' Mono raises UserAddedRow as the new row is entered, and UserDeletedRow alone as it is left
         ' without a value: the layer added for it is dropped, and the grid is rebuilt once it has
-        ' moved its current cell.
+        ' moved its current cell, which then stays on the cell the user moved to. The rows that the
+        ' grid's own rebuild removes (Mono raises UserDeletedRow for them too) leave the layers alone.
         If BorTemp(f).MyLayers.Count > S Then BorTemp(f).MyLayers.RemoveAt(S)
-        BeginInvoke(Sub() Update_DGV2(BorTemp(f)))
+        BeginInvoke(Sub()
+                        Dim MyCell As Point = DGV.CurrentCellAddress
+                        Update_DGV2(BorTemp(f))
+                        If MyCell.X >= 0 And MyCell.Y < DGV.Rows.Count Then DGV.CurrentCell = DGV(MyCell.X, MyCell.Y)
+                    End Sub)
     End Sub
 
     Private Sub GetLayerSections(ByVal i As Integer)
