@@ -16,6 +16,8 @@ Module MainWindowRun
     Private Const WindowWidth = 1280
     Private Answer As Threading.Timer
     Private Closing As Boolean
+    ' the start settings answered with USA; the main window's concrete materials printed, and it closed
+    Private ReadOnly USA As Boolean = Environment.GetCommandLineArgs().Contains("usa")
 
     <STAThread()>
     Sub Main()
@@ -29,6 +31,7 @@ Module MainWindowRun
         Dim Shown = Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible).ToList()
         For Each F In Shown
             If TypeOf F Is FRM_StartSettings Then
+                If USA Then CType(F.Controls.Find("TOG_USA", True)(0), Elegant.Ui.ToggleButton).Pressed = True
                 CType(F.Controls.Find("BTNOk", True)(0), Button).PerformClick()
                 Return
             ElseIf TypeOf F Is FRM_StartAnalysisMethod Then
@@ -50,6 +53,12 @@ Module MainWindowRun
         Dim W = Shown.OfType(Of DeepMainElegant)().FirstOrDefault()
         If W Is Nothing Then Return
         Probe.Stop()
+        If USA Then
+            Console.WriteLine("CONCRETE " & String.Join(",", MOD_3D_Project.Project3D.Concrete.Select(Function(M) M.Name)))
+            Answer = New Threading.Timer(Sub() W.BeginInvoke(New Action(AddressOf AnswerSaveQuestion)), Nothing, 1000, 1000)
+            W.Close()
+            Return
+        End If
         Dim Ribbon = CType(W.Controls.Find("Ribbon1", True)(0), TabControl)
         Dim All = Descendants(Ribbon).ToList()
         Dim Tree = W.Controls.Find("TREE_ALL", True)(0)

@@ -7,23 +7,28 @@ Public Class MainWindowTests
     ''' <summary>What the run printed, whether it ended, its exit code; run once for the tests of this class.</summary>
     Private Shared ReadOnly Run As New Lazy(Of Tuple(Of String, Boolean, Integer))(
         Function()
-            Dim Info As New ProcessStartInfo("mono", "App.Tests.exe") With {
-                .WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory, .UseShellExecute = False, .RedirectStandardOutput = True}
-            Info.EnvironmentVariables("MONO_IOMAP") = "all"
             ' a home of its own: the program keeps its first-start answers and temporary files in the
             ' user's documents folder
             Dim Home = IO.Path.Combine(IO.Path.GetTempPath(), "mainwindow-" & Guid.NewGuid().ToString("N"))
             IO.Directory.CreateDirectory(Home)
-            Info.EnvironmentVariables("HOME") = Home
-            Using P = Process.Start(Info)
-                Dim Output = P.StandardOutput.ReadToEndAsync()
-                Dim Ended = P.WaitForExit(180000)
-                If Not Ended Then P.Kill()
-                Dim Result = Tuple.Create(Output.Result, Ended, If(Ended, P.ExitCode, -1))
-                IO.Directory.Delete(Home, True)
-                Return Result
-            End Using
+            Dim Result = Start("", Home)
+            IO.Directory.Delete(Home, True)
+            Return Result
         End Function)
+
+    ''' <summary>The start (MainWindowRun) given an argument and a home: what it printed, whether it ended, its exit code.</summary>
+    Private Shared Function Start(Arg As String, Home As String) As Tuple(Of String, Boolean, Integer)
+        Dim Info As New ProcessStartInfo("mono", "App.Tests.exe " & Arg) With {
+            .WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory, .UseShellExecute = False, .RedirectStandardOutput = True}
+        Info.EnvironmentVariables("MONO_IOMAP") = "all"
+        Info.EnvironmentVariables("HOME") = Home
+        Using P = Process.Start(Info)
+            Dim Output = P.StandardOutput.ReadToEndAsync()
+            Dim Ended = P.WaitForExit(180000)
+            If Not Ended Then P.Kill()
+            Return Tuple.Create(Output.Result, Ended, If(Ended, P.ExitCode, -1))
+        End Using
+    End Function
 
     <Fact>
     Public Sub MainWindowShowsItsRibbonTreeAndDrawingAreaAndCloses()
@@ -96,6 +101,22 @@ Public Class MainWindowTests
                       "NLLOG NL Analysis, Stage Number 1 name: Operating did not converge - Results not available.",
                       "NLLOG NL Analysis, Stage Number 2 name: Low wave did not converge - Results not available.",
                       "NLLOG NL Analysis, Stage Number 3 name: Seismic did not converge - Results not available."}, Lines)
+    End Sub
+
+    <Fact>
+    Public Sub SecondStartAfterUSAChosenSetsTheUSMaterials()
+        ' the first start keeps its answer USA in the user's documents folder; the second start reads it
+        ' back and sets the US (ACI 318) concretes of the concrete database, with no error box
+        Dim Home = IO.Path.Combine(IO.Path.GetTempPath(), "usastart-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(Home)
+        Try
+            Assert.Equal(0, Start("usa", Home).Item3)
+            Dim Second = Start("usa", Home)
+            Assert.True(Second.Item3 = 0, Second.Item1)
+            Assert.Contains("CONCRETE Fc 3 ksi,Fc 4 ksi,Fc 5 ksi,Fc 6 ksi" & vbLf, Second.Item1)
+        Finally
+            IO.Directory.Delete(Home, True)
+        End Try
     End Sub
 
 End Class
