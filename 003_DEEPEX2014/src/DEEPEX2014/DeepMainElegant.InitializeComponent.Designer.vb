@@ -44,15 +44,15 @@ Partial Class DeepMainElegant
         Me.RibbonTabPage11 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage11", .Text = "Analysis"}
         Me.RibbonTabPage12 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage12", .Text = "Seismic"}
         Me.RibbonTabPage13 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage13", .Text = "Non-linear"}
-        Me.btnProjectInfo = New Elegant.Ui.Button() With {.Name = "btnProjectInfo", .Text = "ProjectInfo"}
-        Me.BTN_MoveModel = New Elegant.Ui.Button() With {.Name = "BTN_MoveModel", .Text = "MoveModel"}
-        Me.btnDesignSectionInfo = New Elegant.Ui.Button() With {.Name = "btnDesignSectionInfo", .Text = "DesignSectionInfo"}
-        Me.btnEditSection = New Elegant.Ui.Button() With {.Name = "btnEditSection", .Text = "EditSection"}
+        Me.btnProjectInfo = New Elegant.Ui.Button() With {.Name = "btnProjectInfo", .Text = "Project Info"}
+        Me.BTN_MoveModel = New Elegant.Ui.Button() With {.Name = "BTN_MoveModel", .Text = "Move Model"}
+        Me.btnDesignSectionInfo = New Elegant.Ui.Button() With {.Name = "btnDesignSectionInfo", .Text = "Section Info"}
+        Me.btnEditSection = New Elegant.Ui.Button() With {.Name = "btnEditSection", .Text = "Edit Section"}
         Me.RibbonGroup_ACT = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_ACT", .Text = "Activation"}
         Me.RibbonGroup7 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup7", .Text = "Language"}
-        Me.btnDesignSectionView = New Elegant.Ui.Button() With {.Name = "btnDesignSectionView", .Text = "DesignSectionView"}
-        Me.btnDesignSectionAdd = New Elegant.Ui.Button() With {.Name = "btnDesignSectionAdd", .Text = "DesignSectionAdd"}
-        Me.btnDeleteSection = New Elegant.Ui.Button() With {.Name = "btnDeleteSection", .Text = "DeleteSection"}
+        Me.btnDesignSectionView = New Elegant.Ui.Button() With {.Name = "btnDesignSectionView", .Text = "View Section"}
+        Me.btnDesignSectionAdd = New Elegant.Ui.Button() With {.Name = "btnDesignSectionAdd", .Text = "Add Section"}
+        Me.btnDeleteSection = New Elegant.Ui.Button() With {.Name = "btnDeleteSection", .Text = "Delete Section"}
         Me.RibbonGroup8 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup8", .Text = "Supports"}
         Me.RibbonGroup9 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup9", .Text = "Tests"}
         Me.RibbonGroup13 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup13", .Text = "Settings"}
@@ -66,10 +66,10 @@ Partial Class DeepMainElegant
         Me.RibbonGroupPanel16 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel16", .Text = "Stages"}
         Me.RibbonGroupPanel18 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel18", .Text = "Non-linear options"}
         Me.RibbonGroupPanel25 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel25", .Text = "Soils"}
-        Me.RBTN_StatisticalSoilParam = New Elegant.Ui.Button() With {.Name = "RBTN_StatisticalSoilParam", .Text = "StatisticalSoilParam"}
-        Me.CHK_UseSoilBond = New Elegant.Ui.CheckBox() With {.Name = "CHK_UseSoilBond", .Text = "UseSoilBond"}
+        Me.RBTN_StatisticalSoilParam = New Elegant.Ui.Button() With {.Name = "RBTN_StatisticalSoilParam", .Text = "Statistical Soil Parameters"}
+        Me.CHK_UseSoilBond = New Elegant.Ui.CheckBox() With {.Name = "CHK_UseSoilBond", .Text = "Use Soil Bond"}
         Me.RibbonGroupPanel_EQ1 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel_EQ1", .Text = "Seismic"}
-        Me.CHK_UseSeismic = New Elegant.Ui.CheckBox() With {.Name = "CHK_UseSeismic", .Text = "UseSeismic"}
+        Me.CHK_UseSeismic = New Elegant.Ui.CheckBox() With {.Name = "CHK_UseSeismic", .Text = "Use Seismic"}
         Me.RibbonGroupPanel_EQ2 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel_EQ2", .Text = "Seismic accelerations"}
         Me.RibbonGroupPanel_EQ3 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel_EQ3", .Text = "Seismic options"}
         Me.RibbonGroupPanel_EQ4 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel_EQ4", .Text = "Seismic method"}
@@ -77,12 +77,12 @@ Partial Class DeepMainElegant
         Me.Label7 = New Elegant.Ui.Label() With {.Name = "Label7", .Text = "Effects"}
         Me.Label5 = New Elegant.Ui.Label() With {.Name = "Label5", .Text = "Height"}
         Me.Label6 = New Elegant.Ui.Label() With {.Name = "Label6", .Text = "B Factor"}
-        Me.RibbonDrop_EQ_Method = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_EQ_Method", .Text = "EQ Method", .Tag = "EQ Method: "}
+        Me.RibbonDrop_EQ_Method = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_EQ_Method", .Text = "Method", .Tag = "Method: "}
         Me.RibbonButton6 = New Elegant.Ui.ToggleButton() With {.Name = "RibbonButton6", .Text = "Seismic Effects"}
-        Me.CHK_EQ_FromHexc = New Elegant.Ui.CheckBox() With {.Name = "CHK_EQ_FromHexc", .Text = "EQ FromHexc"}
+        Me.CHK_EQ_FromHexc = New Elegant.Ui.CheckBox() With {.Name = "CHK_EQ_FromHexc", .Text = "From Excavation Height"}
         Me.RTXT_EQ_B = New Elegant.Ui.TextBox() With {.Name = "RTXT_EQ_B"}
-        Me.RBTN_EQ_PAR_Water = New Elegant.Ui.DropDown() With {.Name = "RBTN_EQ_PAR_Water", .Text = "EQ PAR Water", .Tag = "EQ PAR Water: "}
-        Me.RBTN_EQ_EditParatie = New Elegant.Ui.Button() With {.Name = "RBTN_EQ_EditParatie", .Text = "EQ EditParatie"}
+        Me.RBTN_EQ_PAR_Water = New Elegant.Ui.DropDown() With {.Name = "RBTN_EQ_PAR_Water", .Text = "Water", .Tag = "Water: "}
+        Me.RBTN_EQ_EditParatie = New Elegant.Ui.Button() With {.Name = "RBTN_EQ_EditParatie", .Text = "Edit Non-linear Seismic"}
         Me.RibbonGroup28 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup28", .Text = "Passive pressures"}
         Me.RibbonGroup29 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup29", .Text = "Design codes"}
         Me.RibbonGroup30 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup30", .Text = "Analysis"}
@@ -95,34 +95,34 @@ Partial Class DeepMainElegant
         Me.Label15 = New Elegant.Ui.Label() With {.Name = "Label15", .Text = "Label15"}
         Me.Separator5 = New Elegant.Ui.Separator() With {.Name = "Separator5"}
         Me.RibbonDrop_Wall1_D = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_Wall1_D", .Text = "Wall 1 δ"}
-        Me.RibbonDrop_Drive_FrictionMode = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_Drive_FrictionMode", .Text = "Drive FrictionMode", .Tag = "Drive FrictionMode: "}
-        Me.RibbonDrop_RES_FrictionMode = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_RES_FrictionMode", .Text = "RES FrictionMode", .Tag = "RES FrictionMode: "}
+        Me.RibbonDrop_Drive_FrictionMode = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_Drive_FrictionMode", .Text = "Drive", .Tag = "Drive: "}
+        Me.RibbonDrop_RES_FrictionMode = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_RES_FrictionMode", .Text = "Resist", .Tag = "Resist: "}
         Me.RTXT_Wall1_D = New Elegant.Ui.TextBox() With {.Name = "RTXT_Wall1_D"}
         Me.Separator4 = New Elegant.Ui.Separator() With {.Name = "Separator4"}
         Me.RibbonDrop_Wall2_D = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_Wall2_D", .Text = "Wall 2 δ"}
-        Me.RibbonDrop_Drive_FrictionMode2 = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_Drive_FrictionMode2", .Text = "Drive FrictionMode2", .Tag = "Drive FrictionMode2: "}
-        Me.RibbonDrop_RES_FrictionMode2 = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_RES_FrictionMode2", .Text = "RES FrictionMode2", .Tag = "RES FrictionMode2: "}
+        Me.RibbonDrop_Drive_FrictionMode2 = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_Drive_FrictionMode2", .Text = "Drive", .Tag = "Drive: "}
+        Me.RibbonDrop_RES_FrictionMode2 = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_RES_FrictionMode2", .Text = "Resist", .Tag = "Resist: "}
         Me.RTXT_Wall2_D = New Elegant.Ui.TextBox() With {.Name = "RTXT_Wall2_D"}
-        Me.RibbonDrop_SupportModel = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_SupportModel", .Text = "SupportModel", .Tag = "SupportModel: "}
-        Me.RibbonDropDown_Cantilever = New Elegant.Ui.DropDown() With {.Name = "RibbonDropDown_Cantilever", .Text = "Down Cantilever", .Tag = "Down Cantilever: "}
+        Me.RibbonDrop_SupportModel = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_SupportModel", .Text = "Support Model", .Tag = "Support Model: "}
+        Me.RibbonDropDown_Cantilever = New Elegant.Ui.DropDown() With {.Name = "RibbonDropDown_Cantilever", .Text = "Cantilever", .Tag = "Cantilever: "}
         Me.RBTN_StageMethods = New Elegant.Ui.Button() With {.Name = "RBTN_StageMethods", .Text = "StageMethods"}
         Me.RibbonGroup_Results_Stability = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_Results_Stability", .Text = "Stability"}
-        Me.RBTN_Results_WallFS = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_WallFS", .Text = "WallFS"}
+        Me.RBTN_Results_WallFS = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_WallFS", .Text = "Wall FS"}
         Me.RBTN_Results_Global = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Global", .Text = "Global"}
-        Me.RBTN_Results_GlobalContours = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_GlobalContours", .Text = "GlobalContours"}
-        Me.RBTN_Results_GlobalSlices = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_GlobalSlices", .Text = "GlobalSlices"}
+        Me.RBTN_Results_GlobalContours = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_GlobalContours", .Text = "Global Contours"}
+        Me.RBTN_Results_GlobalSlices = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_GlobalSlices", .Text = "Global Slices"}
         Me.RBTN_Results_Moment = New Elegant.Ui.RibbonGroup() With {.Name = "RBTN_Results_Moment", .Text = "Wall results"}
-        Me.RBTN_Results_WallM = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_WallM", .Text = "WallM"}
+        Me.RBTN_Results_WallM = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_WallM", .Text = "Moment"}
         Me.RBTN_Results_Shear = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Shear", .Text = "Shear"}
         Me.RBTN_Results_Displacement = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Displacement", .Text = "Displacement"}
-        Me.RBTN_Results_SupportR = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_SupportR", .Text = "SupportR"}
+        Me.RBTN_Results_SupportR = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_SupportR", .Text = "Support Reactions"}
         Me.RibbonGroup36 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup36", .Text = "Pressures"}
-        Me.RBTN_Results_Sht_Wall = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Sht_Wall", .Text = "Sht Wall"}
-        Me.RBTN_Results_Svt_Wall = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Svt_Wall", .Text = "Svt Wall"}
-        Me.RBTN_Results_Sve_Wall = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Sve_Wall", .Text = "Sve Wall"}
-        Me.RBTN_Results_q = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_q", .Text = "q"}
-        Me.RBTN_Results_EQ = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_EQ", .Text = "EQ"}
-        Me.RBTN_Results_Uwall = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Uwall", .Text = "Uwall"}
+        Me.RBTN_Results_Sht_Wall = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Sht_Wall", .Text = "Horizontal Stress"}
+        Me.RBTN_Results_Svt_Wall = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Svt_Wall", .Text = "Vertical Stress"}
+        Me.RBTN_Results_Sve_Wall = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Sve_Wall", .Text = "Vertical Effective Stress"}
+        Me.RBTN_Results_q = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_q", .Text = "Surcharges"}
+        Me.RBTN_Results_EQ = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_EQ", .Text = "Seismic"}
+        Me.RBTN_Results_Uwall = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Uwall", .Text = "Water Pressures"}
         Me.RibbonGroup_Results_SoilMass = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_Results_SoilMass", .Text = "Soil mass"}
         Me.RBTN_Results_Ucontours = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Ucontours", .Text = "Ucontours"}
         Me.RBTN_Results_Whead = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Whead", .Text = "Whead"}
@@ -131,20 +131,20 @@ Partial Class DeepMainElegant
         Me.RBTN_Results_SVTcontours = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_SVTcontours", .Text = "SVTcontours"}
         Me.RBTN_Results_SveContours = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_SveContours", .Text = "SveContours"}
         Me.RibbonGroup38 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup38", .Text = "Envelope"}
-        Me.RBTN_Results_ShowMinMax = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_ShowMinMax", .Text = "ShowMinMax"}
+        Me.RBTN_Results_ShowMinMax = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_ShowMinMax", .Text = "Show Min Max"}
         Me.RBTN_Results_Envelope = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Envelope", .Text = "Envelope"}
         Me.RibbonGroup44 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup44", .Text = "Calculate"}
         Me.RibbonGroup45 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup45", .Text = "Summary"}
-        Me.RBTN_ShowWarnings = New Elegant.Ui.Button() With {.Name = "RBTN_ShowWarnings", .Text = "ShowWarnings"}
-        Me.RBTN_ShowSummaryALL = New Elegant.Ui.Button() With {.Name = "RBTN_ShowSummaryALL", .Text = "ShowSummaryALL", .Tag = 2}
-        Me.RBTN_ShowSummary = New Elegant.Ui.Button() With {.Name = "RBTN_ShowSummary", .Text = "ShowSummary"}
+        Me.RBTN_ShowWarnings = New Elegant.Ui.Button() With {.Name = "RBTN_ShowWarnings", .Text = "Warnings"}
+        Me.RBTN_ShowSummaryALL = New Elegant.Ui.Button() With {.Name = "RBTN_ShowSummaryALL", .Text = "Summary All", .Tag = 2}
+        Me.RBTN_ShowSummary = New Elegant.Ui.Button() With {.Name = "RBTN_ShowSummary", .Text = "Summary"}
         Me.RibbonGroup46 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup46", .Text = "Print"}
         Me.RBTN_Print_Screen = New Elegant.Ui.Button() With {.Name = "RBTN_Print_Screen", .Text = "Print Screen"}
         Me.RibbonGroupBefRawData = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupBefRawData", .Text = "Non-linear files"}
-        Me.RBTN_PAR_ShowInput = New Elegant.Ui.Button() With {.Name = "RBTN_PAR_ShowInput", .Text = "PAR ShowInput"}
-        Me.RBTN_PAR_ShowOutput = New Elegant.Ui.Button() With {.Name = "RBTN_PAR_ShowOutput", .Text = "PAR ShowOutput"}
-        Me.RBTN_PAR_ShowXYE = New Elegant.Ui.Button() With {.Name = "RBTN_PAR_ShowXYE", .Text = "PAR ShowXYE"}
-        Me.CHK_Paratie_CopyToDirectory = New Elegant.Ui.CheckBox() With {.Name = "CHK_Paratie_CopyToDirectory", .Text = "Paratie CopyToDirectory"}
+        Me.RBTN_PAR_ShowInput = New Elegant.Ui.Button() With {.Name = "RBTN_PAR_ShowInput", .Text = "Show Input"}
+        Me.RBTN_PAR_ShowOutput = New Elegant.Ui.Button() With {.Name = "RBTN_PAR_ShowOutput", .Text = "Show Output"}
+        Me.RBTN_PAR_ShowXYE = New Elegant.Ui.Button() With {.Name = "RBTN_PAR_ShowXYE", .Text = "Show XYE"}
+        Me.CHK_Paratie_CopyToDirectory = New Elegant.Ui.CheckBox() With {.Name = "CHK_Paratie_CopyToDirectory", .Text = "Copy to Directory"}
         Me.RibbonGroup_Conventional_WallEmbed = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_Conventional_WallEmbed", .Text = "Wall embedment"}
         Me.RibbonGroup_Paratie_Zcut = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_Paratie_Zcut", .Text = "Cut-off depth"}
         Me.RibbonGroup_Conventional_Basal = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_Conventional_Basal", .Text = "Basal stability"}
@@ -158,11 +158,11 @@ Partial Class DeepMainElegant
         Me.RibbonGroup58 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup58", .Text = "Schedule"}
         Me.RibbonGroup59 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup59", .Text = "Drilling (HDD)"}
         Me.RibbonGroup60 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup60", .Text = "Structural codes"}
-        Me.RibbonDrop_SteelCode_Allow = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_SteelCode_Allow", .Text = "SteelCode Allow", .Tag = "SteelCode Allow: "}
-        Me.RDROP_STR_Standard = New Elegant.Ui.DropDown() With {.Name = "RDROP_STR_Standard", .Text = "RDROP STR Standard", .Tag = "RDROP STR Standard: "}
-        Me.RBTN_CONC_Code = New Elegant.Ui.DropDown() With {.Name = "RBTN_CONC_Code", .Text = "CONC Code", .Tag = "CONC Code: "}
-        Me.CHK_Use_WallFS = New Elegant.Ui.CheckBox() With {.Name = "CHK_Use_WallFS", .Text = "Use WallFS"}
-        Me.CHK_IncludeAxial = New Elegant.Ui.CheckBox() With {.Name = "CHK_IncludeAxial", .Text = "IncludeAxial"}
+        Me.RibbonDrop_SteelCode_Allow = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_SteelCode_Allow", .Text = "Steel", .Tag = "Steel: "}
+        Me.RDROP_STR_Standard = New Elegant.Ui.DropDown() With {.Name = "RDROP_STR_Standard", .Text = "Sizes", .Tag = "Sizes: "}
+        Me.RBTN_CONC_Code = New Elegant.Ui.DropDown() With {.Name = "RBTN_CONC_Code", .Text = "Concrete", .Tag = "Concrete: "}
+        Me.CHK_Use_WallFS = New Elegant.Ui.CheckBox() With {.Name = "CHK_Use_WallFS", .Text = "Use Wall FS"}
+        Me.CHK_IncludeAxial = New Elegant.Ui.CheckBox() With {.Name = "CHK_IncludeAxial", .Text = "Include Axial"}
         Me.RTXT_Wall_STR_FS = New Elegant.Ui.TextBox() With {.Name = "RTXT_Wall_STR_FS", .LabelText = "Wall FS", .TextEditorWidth = 50, .Size = New System.Drawing.Size(105, 20)}
         Me.RBTN_OptimizeOptions = New Elegant.Ui.Button() With {.Name = "RBTN_OptimizeOptions", .Text = "OptimizeOptions"}
         Me.CHK_Optimize_Supports = New Elegant.Ui.CheckBox() With {.Name = "CHK_Optimize_Supports", .Text = "Optimize Supports"}
@@ -171,10 +171,10 @@ Partial Class DeepMainElegant
         Me.TXT_ToeMinFS = New Elegant.Ui.TextBox() With {.Name = "TXT_ToeMinFS"}
         Me.RTXT_TOE_DL = New Elegant.Ui.TextBox() With {.Name = "RTXT_TOE_DL"}
         Me.RibbonGroup61 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup61", .Text = "Grid and snap"}
-        Me.btnGRID = New Elegant.Ui.ToggleButton() With {.Name = "btnGRID", .Text = "GRID"}
-        Me.btnAxesOnOff = New Elegant.Ui.ToggleButton() With {.Name = "btnAxesOnOff", .Text = "AxesOnOff"}
-        Me.btnSNAP = New Elegant.Ui.ToggleButton() With {.Name = "btnSNAP", .Text = "SNAP"}
-        Me.btnSnapOption = New Elegant.Ui.Button() With {.Name = "btnSnapOption", .Text = "SnapOption"}
+        Me.btnGRID = New Elegant.Ui.ToggleButton() With {.Name = "btnGRID", .Text = "Grid"}
+        Me.btnAxesOnOff = New Elegant.Ui.ToggleButton() With {.Name = "btnAxesOnOff", .Text = "Axes On/Off"}
+        Me.btnSNAP = New Elegant.Ui.ToggleButton() With {.Name = "btnSNAP", .Text = "Snap"}
+        Me.btnSnapOption = New Elegant.Ui.Button() With {.Name = "btnSnapOption", .Text = "Snap Options"}
         Me.RibbonGroup62 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup62", .Text = "Tools"}
         Me.ToolBarButton45N = New Elegant.Ui.Button() With {.Name = "ToolBarButton45N", .Text = "Zoom In"}
         Me.ToolBarButton46N = New Elegant.Ui.Button() With {.Name = "ToolBarButton46N", .Text = "Zoom Out"}
@@ -184,11 +184,11 @@ Partial Class DeepMainElegant
         Me.ToolBarButton45NN = New Elegant.Ui.ToggleButton() With {.Name = "ToolBarButton45NN", .Text = "Show Soil CF"}
         Me.ToolBarButton46NN = New Elegant.Ui.ToggleButton() With {.Name = "ToolBarButton46NN", .Text = "Show XY"}
         Me.ToolBarButton47NN = New Elegant.Ui.ToggleButton() With {.Name = "ToolBarButton47NN", .Text = "Show Dimensions"}
-        Me.TLB_ShowAssumptions = New Elegant.Ui.ToggleButton() With {.Name = "TLB_ShowAssumptions", .Text = "TLB ShowAssumptions"}
-        Me.TLB_ShowKaKp = New Elegant.Ui.ToggleButton() With {.Name = "TLB_ShowKaKp", .Text = "TLB ShowKaKp"}
+        Me.TLB_ShowAssumptions = New Elegant.Ui.ToggleButton() With {.Name = "TLB_ShowAssumptions", .Text = "Show Assumptions"}
+        Me.TLB_ShowKaKp = New Elegant.Ui.ToggleButton() With {.Name = "TLB_ShowKaKp", .Text = "Show Ka Kp"}
         Me.RibbonGroup64 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup64", .Text = "View"}
-        Me.TLSTR_TopView = New Elegant.Ui.Button() With {.Name = "TLSTR_TopView", .Text = "TLSTR TopView"}
-        Me.TLSTR_2Dplan = New Elegant.Ui.Button() With {.Name = "TLSTR_2Dplan", .Text = "TLSTR 2Dplan"}
+        Me.TLSTR_TopView = New Elegant.Ui.Button() With {.Name = "TLSTR_TopView", .Text = "Top View"}
+        Me.TLSTR_2Dplan = New Elegant.Ui.Button() With {.Name = "TLSTR_2Dplan", .Text = "2D Plan"}
         Me.TLSTR_3D = New Elegant.Ui.Button() With {.Name = "TLSTR_3D", .Text = "TLSTR 3D", .Visible = False}
         Me.RibbonGroup65 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup65", .Text = "Draw to graphics"}
         Me.Label19 = New Elegant.Ui.Label() With {.Name = "Label19", .Text = "Item to Draw"}
@@ -196,24 +196,24 @@ Partial Class DeepMainElegant
         Me.CBX_DrawItemToGraphics.Items.AddRange(New Object() {"Wall", "Supports", "Line loads", "Soil layers", "Surface point", "Surface line", "Boring section", "Groundwater", "Footing", "Surcharges"})
         Me.RibbonGroup66 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup66", .Text = "Cost"}
         Me.MNU_Gen3D = New Elegant.Ui.Button() With {.Name = "MNU_Gen3D", .Text = "Gen3D"}
-        Me.RBTN_CostOptions = New Elegant.Ui.Button() With {.Name = "RBTN_CostOptions", .Text = "CostOptions"}
+        Me.RBTN_CostOptions = New Elegant.Ui.Button() With {.Name = "RBTN_CostOptions", .Text = "Cost Options"}
         Me.CHK_Cost_Calc = New Elegant.Ui.CheckBox() With {.Name = "CHK_Cost_Calc", .Text = "Cost Calc"}
         Me.CHK_Schedule_Use = New Elegant.Ui.CheckBox() With {.Name = "CHK_Schedule_Use", .Text = "Schedule Use"}
         Me.RBTN_Crews = New Elegant.Ui.Button() With {.Name = "RBTN_Crews", .Text = "Crews"}
-        Me.RBTN_StageTimes = New Elegant.Ui.Button() With {.Name = "RBTN_StageTimes", .Text = "StageTimes"}
+        Me.RBTN_StageTimes = New Elegant.Ui.Button() With {.Name = "RBTN_StageTimes", .Text = "Stage Times"}
         Me.RBTN_Expenses = New Elegant.Ui.Button() With {.Name = "RBTN_Expenses", .Text = "Expenses"}
         Me.ListBoringDS = New Elegant.Ui.ComboBox() With {.Name = "ListBoringDS"}
         Me.RTXT_SurfaceEL_EL = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_SurfaceEL_EL", .DecimalPlaces = 3}
         Me.RTXT_SurfaceEL_Center = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_SurfaceEL_Center", .DecimalPlaces = 3}
         Me.RTXT_SurfaceEL_R = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_SurfaceEL_R", .DecimalPlaces = 3}
         Me.Separator6 = New Elegant.Ui.Separator() With {.Name = "Separator6"}
-        Me.RibbonDrop_SurfaceOptions = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_SurfaceOptions", .Text = "SurfaceOptions"}
+        Me.RibbonDrop_SurfaceOptions = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_SurfaceOptions", .Text = "Surface Options"}
         Me.RTXT_Water_Left = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_Water_Left", .DecimalPlaces = 3}
         Me.RTXT_Water_Center = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_Water_Center", .DecimalPlaces = 3}
         Me.RTXT_Water_Right = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_Water_Right", .DecimalPlaces = 3}
-        Me.BTN_Stage_Add = New Elegant.Ui.Button() With {.Name = "BTN_Stage_Add", .Text = "Stage Add"}
+        Me.BTN_Stage_Add = New Elegant.Ui.Button() With {.Name = "BTN_Stage_Add", .Text = "Add Stage"}
         Me.Label1 = New Elegant.Ui.Label() With {.Name = "Label1", .Text = "Water EL"}
-        Me.RibbonDrop_DrainedMode = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_DrainedMode", .Text = "DrainedMode", .Tag = "DrainedMode: "}
+        Me.RibbonDrop_DrainedMode = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_DrainedMode", .Text = "Drained", .Tag = "Drained: "}
         Me._PanelMain = New System.Windows.Forms.Panel() With {.Name = "_PanelMain", .Dock = System.Windows.Forms.DockStyle.Fill}
         Me.SplitContainerMain = New System.Windows.Forms.SplitContainer() With {.Name = "SplitContainerMain", .Dock = System.Windows.Forms.DockStyle.Fill}
         Me.ToolStrip1 = New System.Windows.Forms.ToolStrip() With {.Name = "ToolStrip1"}
@@ -265,17 +265,17 @@ Partial Class DeepMainElegant
         Me.TabPage16 = New System.Windows.Forms.TabPage() With {.Name = "TabPage16", .Text = "Messages"}
         Me.TXT_CalgMSG = New System.Windows.Forms.TextBox() With {.Name = "TXT_CalgMSG", .Location = New System.Drawing.Point(3, 3)}
         Me.RBTN_Show_CF = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Show_CF", .Text = "Show CF"}
-        Me.RBTN_Show_Dim = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Show_Dim", .Text = "Show Dim"}
+        Me.RBTN_Show_Dim = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Show_Dim", .Text = "Show Dimensions"}
         Me.RBTN_Show_Assumptions = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Show_Assumptions", .Text = "Show Assumptions"}
-        Me.RBTN_ShowXY = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_ShowXY", .Text = "ShowXY"}
-        Me.btnAxesOn2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAxesOn2", .Text = "AxesOn2"}
+        Me.RBTN_ShowXY = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_ShowXY", .Text = "Show XY"}
+        Me.btnAxesOn2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAxesOn2", .Text = "Axes"}
         Me.RBTN_Snap = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Snap", .Text = "Snap"}
-        Me.RBTN_ZoomIn = New Elegant.Ui.Button() With {.Name = "RBTN_ZoomIn", .Text = "ZoomIn"}
-        Me.RBTN_ZoomOut = New Elegant.Ui.Button() With {.Name = "RBTN_ZoomOut", .Text = "ZoomOut"}
-        Me.RBTN_ZoomAll = New Elegant.Ui.Button() With {.Name = "RBTN_ZoomAll", .Text = "ZoomAll"}
+        Me.RBTN_ZoomIn = New Elegant.Ui.Button() With {.Name = "RBTN_ZoomIn", .Text = "Zoom In"}
+        Me.RBTN_ZoomOut = New Elegant.Ui.Button() With {.Name = "RBTN_ZoomOut", .Text = "Zoom Out"}
+        Me.RBTN_ZoomAll = New Elegant.Ui.Button() With {.Name = "RBTN_ZoomAll", .Text = "Zoom All"}
         Me.ButtonGroup2 = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroup2"}
-        Me.btnCalcSelected = New Elegant.Ui.Button() With {.Name = "btnCalcSelected", .Text = "CalcSelected"}
-        Me.btnCalcAll = New Elegant.Ui.Button() With {.Name = "btnCalcAll", .Text = "CalcAll"}
+        Me.btnCalcSelected = New Elegant.Ui.Button() With {.Name = "btnCalcSelected", .Text = "Calc Selected"}
+        Me.btnCalcAll = New Elegant.Ui.Button() With {.Name = "btnCalcAll", .Text = "Calc All"}
         Me.LabelCalculate = New Elegant.Ui.Label() With {.Name = "LabelCalculate", .Text = "LabelCalculate"}
         Me.CNTM_Tab = New System.Windows.Forms.ContextMenuStrip() With {.Name = "CNTM_Tab"}
         Me.ToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "ToolStripMenuItem1", .Text = "StripMenuItem1"}
@@ -298,49 +298,49 @@ Partial Class DeepMainElegant
         Me.OpenFileDialog1 = New System.Windows.Forms.OpenFileDialog()
         Me.SaveFileDialog2 = New System.Windows.Forms.SaveFileDialog()
         Me.PopupMenu1 = New Elegant.Ui.PopupMenu()
-        Me.RBTM_EQ_Semirigid = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_Semirigid", .Text = "EQ Semirigid"}
-        Me.RBTM__EQ_RichardsShi = New Elegant.Ui.Button() With {.Name = "RBTM__EQ_RichardsShi", .Text = "EQ RichardsShi"}
-        Me.RBTM_EQ_WoodAuto = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_WoodAuto", .Text = "EQ WoodAuto"}
-        Me.RBTM_EQ_User = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_User", .Text = "EQ User"}
+        Me.RBTM_EQ_Semirigid = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_Semirigid", .Text = "Semi-rigid"}
+        Me.RBTM__EQ_RichardsShi = New Elegant.Ui.Button() With {.Name = "RBTM__EQ_RichardsShi", .Text = "Richards-Shi"}
+        Me.RBTM_EQ_WoodAuto = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_WoodAuto", .Text = "Wood Auto"}
+        Me.RBTM_EQ_User = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_User", .Text = "User"}
         Me.PopupMenu2 = New Elegant.Ui.PopupMenu()
-        Me.RBTM_EQ_PAR_Pervious = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_PAR_Pervious", .Text = "EQ PAR Pervious", .Tag = 1}
-        Me.RBTM_EQ_PAR_Impervious = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_PAR_Impervious", .Text = "EQ PAR Impervious", .Tag = 0}
+        Me.RBTM_EQ_PAR_Pervious = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_PAR_Pervious", .Text = "Pervious", .Tag = 1}
+        Me.RBTM_EQ_PAR_Impervious = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_PAR_Impervious", .Text = "Impervious", .Tag = 0}
         Me.PopupMenu3 = New Elegant.Ui.PopupMenu()
-        Me.RBTM_Analysis_Conventional = New Elegant.Ui.Button() With {.Name = "RBTM_Analysis_Conventional", .Text = "Analysis Conventional"}
+        Me.RBTM_Analysis_Conventional = New Elegant.Ui.Button() With {.Name = "RBTM_Analysis_Conventional", .Text = "Limit Equilibrium"}
         Me.RBTM_Analysis_Paratie = New Elegant.Ui.Button() With {.Name = "RBTM_Analysis_Paratie", .Text = "Analysis Paratie"}
         Me.PopupMenu6 = New Elegant.Ui.PopupMenu()
-        Me.RBTM_Drained_Drained = New Elegant.Ui.Button() With {.Name = "RBTM_Drained_Drained", .Text = "Drained Drained"}
-        Me.RBTM_Drained_Undrained = New Elegant.Ui.Button() With {.Name = "RBTM_Drained_Undrained", .Text = "Drained Undrained"}
-        Me.RBTM_Drained_SelectUndrained = New Elegant.Ui.Button() With {.Name = "RBTM_Drained_SelectUndrained", .Text = "Drained SelectUndrained"}
+        Me.RBTM_Drained_Drained = New Elegant.Ui.Button() With {.Name = "RBTM_Drained_Drained", .Text = "Drained"}
+        Me.RBTM_Drained_Undrained = New Elegant.Ui.Button() With {.Name = "RBTM_Drained_Undrained", .Text = "Undrained"}
+        Me.RBTM_Drained_SelectUndrained = New Elegant.Ui.Button() With {.Name = "RBTM_Drained_SelectUndrained", .Text = "Select Undrained"}
         Me.PopupMenu7 = New Elegant.Ui.PopupMenu()
-        Me.RBTM_Water_Hydrostatic = New Elegant.Ui.Button() With {.Name = "RBTM_Water_Hydrostatic", .Text = "Water Hydrostatic"}
-        Me.RBTM_Water_SimpleFlow = New Elegant.Ui.Button() With {.Name = "RBTM_Water_SimpleFlow", .Text = "Water SimpleFlow"}
-        Me.RBTM_Water_Flownet = New Elegant.Ui.Button() With {.Name = "RBTM_Water_Flownet", .Text = "Water Flownet"}
-        Me.RBTM_Water_UserMode = New Elegant.Ui.Button() With {.Name = "RBTM_Water_UserMode", .Text = "Water UserMode"}
+        Me.RBTM_Water_Hydrostatic = New Elegant.Ui.Button() With {.Name = "RBTM_Water_Hydrostatic", .Text = "Hydrostatic"}
+        Me.RBTM_Water_SimpleFlow = New Elegant.Ui.Button() With {.Name = "RBTM_Water_SimpleFlow", .Text = "Simple Flow"}
+        Me.RBTM_Water_Flownet = New Elegant.Ui.Button() With {.Name = "RBTM_Water_Flownet", .Text = "Flow Net"}
+        Me.RBTM_Water_UserMode = New Elegant.Ui.Button() With {.Name = "RBTM_Water_UserMode", .Text = "User"}
         Me.PopupMenu8 = New Elegant.Ui.PopupMenu()
-        Me.RBTM_DR_D_No = New Elegant.Ui.Button() With {.Name = "RBTM_DR_D_No", .Text = "DR D No"}
-        Me.RBTM_DR_D_Coulomb = New Elegant.Ui.Button() With {.Name = "RBTM_DR_D_Coulomb", .Text = "DR D Coulomb"}
+        Me.RBTM_DR_D_No = New Elegant.Ui.Button() With {.Name = "RBTM_DR_D_No", .Text = "No Friction"}
+        Me.RBTM_DR_D_Coulomb = New Elegant.Ui.Button() With {.Name = "RBTM_DR_D_Coulomb", .Text = "Coulomb"}
         Me.PopupMenu9 = New Elegant.Ui.PopupMenu()
-        Me.RBTM_RES_D_Ignore = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_Ignore", .Text = "RES D Ignore"}
-        Me.RBTM_RES_D_Coulomb = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_Coulomb", .Text = "RES D Coulomb"}
-        Me.RBTM_RES_D_Caquot = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_Caquot", .Text = "RES D Caquot"}
-        Me.RBTM_RED_D_Lancellotta = New Elegant.Ui.Button() With {.Name = "RBTM_RED_D_Lancellotta", .Text = "RED D Lancellotta"}
+        Me.RBTM_RES_D_Ignore = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_Ignore", .Text = "Ignore"}
+        Me.RBTM_RES_D_Coulomb = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_Coulomb", .Text = "Coulomb"}
+        Me.RBTM_RES_D_Caquot = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_Caquot", .Text = "Caquot"}
+        Me.RBTM_RED_D_Lancellotta = New Elegant.Ui.Button() With {.Name = "RBTM_RED_D_Lancellotta", .Text = "Lancellotta"}
         Me.PopupMenu10 = New Elegant.Ui.PopupMenu()
-        Me.RBTM_DR_D_No2 = New Elegant.Ui.Button() With {.Name = "RBTM_DR_D_No2", .Text = "DR D No2"}
-        Me.RBTM_DR_D_Coulomb2 = New Elegant.Ui.Button() With {.Name = "RBTM_DR_D_Coulomb2", .Text = "DR D Coulomb2"}
+        Me.RBTM_DR_D_No2 = New Elegant.Ui.Button() With {.Name = "RBTM_DR_D_No2", .Text = "No Friction"}
+        Me.RBTM_DR_D_Coulomb2 = New Elegant.Ui.Button() With {.Name = "RBTM_DR_D_Coulomb2", .Text = "Coulomb"}
         Me.PopupMenu11 = New Elegant.Ui.PopupMenu()
-        Me.RBTM_RES_D_Ignore2 = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_Ignore2", .Text = "RES D Ignore2"}
-        Me.RBTM_RES_D_Columb2 = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_Columb2", .Text = "RES D Columb2"}
-        Me.RBTM_RES_D_Caquot2 = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_Caquot2", .Text = "RES D Caquot2"}
-        Me.RBTM_RES_D_Lancellotta2 = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_Lancellotta2", .Text = "RES D Lancellotta2"}
+        Me.RBTM_RES_D_Ignore2 = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_Ignore2", .Text = "Ignore"}
+        Me.RBTM_RES_D_Columb2 = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_Columb2", .Text = "Coulomb"}
+        Me.RBTM_RES_D_Caquot2 = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_Caquot2", .Text = "Caquot"}
+        Me.RBTM_RES_D_Lancellotta2 = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_Lancellotta2", .Text = "Lancellotta"}
         Me.PopupMenu12 = New Elegant.Ui.PopupMenu()
-        Me.RBTM_Drive_Ka = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_Ka", .Text = "Drive Ka"}
-        Me.RBTM_Drive_Ko = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_Ko", .Text = "Drive Ko"}
-        Me.RBTM_Drive_Peck = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_Peck", .Text = "Drive Peck"}
-        Me.RBTM_Drive_CustomTrap = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_CustomTrap", .Text = "Drive CustomTrap"}
-        Me.RBTM_Drive_FHWA = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_FHWA", .Text = "Drive FHWA"}
-        Me.RBTM_Drive_TwoStep = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_TwoStep", .Text = "Drive TwoStep"}
-        Me.RBTM_Drive_User = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_User", .Text = "Drive User"}
+        Me.RBTM_Drive_Ka = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_Ka", .Text = "Active"}
+        Me.RBTM_Drive_Ko = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_Ko", .Text = "At Rest"}
+        Me.RBTM_Drive_Peck = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_Peck", .Text = "Peck"}
+        Me.RBTM_Drive_CustomTrap = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_CustomTrap", .Text = "Custom Trapezoidal"}
+        Me.RBTM_Drive_FHWA = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_FHWA", .Text = "FHWA"}
+        Me.RBTM_Drive_TwoStep = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_TwoStep", .Text = "Two Step"}
+        Me.RBTM_Drive_User = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_User", .Text = "User"}
         Me.PopupMenu13 = New Elegant.Ui.PopupMenu()
         Me.RBTM_SupportMode_Normal = New Elegant.Ui.Button() With {.Name = "RBTM_SupportMode_Normal", .Text = "SupportMode Normal"}
         Me.RBTM_SupportMode_Trib = New Elegant.Ui.Button() With {.Name = "RBTM_SupportMode_Trib", .Text = "SupportMode Trib"}
@@ -348,14 +348,14 @@ Partial Class DeepMainElegant
         Me.RBTM_CANT_Free = New Elegant.Ui.Button() With {.Name = "RBTM_CANT_Free", .Text = "CANT Free"}
         Me.RBTM_CANT_Fixed = New Elegant.Ui.Button() With {.Name = "RBTM_CANT_Fixed", .Text = "CANT Fixed"}
         Me.PopupMenu15 = New Elegant.Ui.PopupMenu()
-        Me.RBTM_DR_Below_Normal = New Elegant.Ui.Button() With {.Name = "RBTM_DR_Below_Normal", .Text = "DR Below Normal"}
-        Me.RBTM_DR_Below_Zero = New Elegant.Ui.Button() With {.Name = "RBTM_DR_Below_Zero", .Text = "DR Below Zero"}
-        Me.RBTM_DR_Below_Ka = New Elegant.Ui.Button() With {.Name = "RBTM_DR_Below_Ka", .Text = "DR Below Ka"}
+        Me.RBTM_DR_Below_Normal = New Elegant.Ui.Button() With {.Name = "RBTM_DR_Below_Normal", .Text = "Normal"}
+        Me.RBTM_DR_Below_Zero = New Elegant.Ui.Button() With {.Name = "RBTM_DR_Below_Zero", .Text = "Zero"}
+        Me.RBTM_DR_Below_Ka = New Elegant.Ui.Button() With {.Name = "RBTM_DR_Below_Ka", .Text = "Ka"}
         Me.PopupMenu16 = New Elegant.Ui.PopupMenu()
-        Me.RBTM_RES_Kp = New Elegant.Ui.Button() With {.Name = "RBTM_RES_Kp", .Text = "RES Kp"}
-        Me.RBTM_RES_Ko = New Elegant.Ui.Button() With {.Name = "RBTM_RES_Ko", .Text = "RES Ko"}
-        Me.RBTM_RES_KoMult = New Elegant.Ui.Button() With {.Name = "RBTM_RES_KoMult", .Text = "RES KoMult"}
-        Me.RBTM_RES_KpDivide = New Elegant.Ui.Button() With {.Name = "RBTM_RES_KpDivide", .Text = "RES KpDivide"}
+        Me.RBTM_RES_Kp = New Elegant.Ui.Button() With {.Name = "RBTM_RES_Kp", .Text = "Passive"}
+        Me.RBTM_RES_Ko = New Elegant.Ui.Button() With {.Name = "RBTM_RES_Ko", .Text = "At Rest"}
+        Me.RBTM_RES_KoMult = New Elegant.Ui.Button() With {.Name = "RBTM_RES_KoMult", .Text = "Ko Multiplied"}
+        Me.RBTM_RES_KpDivide = New Elegant.Ui.Button() With {.Name = "RBTM_RES_KpDivide", .Text = "Kp Divided"}
         Me.RBTM_Analysis_Both = New Elegant.Ui.Button() With {.Name = "RBTM_Analysis_Both", .Text = "Analysis Both"}
         Me.PopupMenu17 = New Elegant.Ui.PopupMenu()
         Me.RBTM_WALL1_D_No = New Elegant.Ui.Button() With {.Name = "RBTM_WALL1_D_No", .Text = "No Friction"}
@@ -366,49 +366,49 @@ Partial Class DeepMainElegant
         Me.RBTM_WALL2_D_PerCent = New Elegant.Ui.Button() With {.Name = "RBTM_WALL2_D_PerCent", .Text = "δ in % of φ"}
         Me.RBTM_WALL2_D_Set = New Elegant.Ui.Button() With {.Name = "RBTM_WALL2_D_Set", .Text = "Set δ"}
         Me.PopupMenu19 = New Elegant.Ui.PopupMenu()
-        Me.RBTM_Change_Add = New Elegant.Ui.Button() With {.Name = "RBTM_Change_Add", .Text = "Change Add"}
-        Me.RBTM_Change_EraseStageAll = New Elegant.Ui.Button() With {.Name = "RBTM_Change_EraseStageAll", .Text = "Change EraseStageAll"}
-        Me.RBTM_Change_EraseAll = New Elegant.Ui.Button() With {.Name = "RBTM_Change_EraseAll", .Text = "Change EraseAll"}
+        Me.RBTM_Change_Add = New Elegant.Ui.Button() With {.Name = "RBTM_Change_Add", .Text = "Add Soil Change"}
+        Me.RBTM_Change_EraseStageAll = New Elegant.Ui.Button() With {.Name = "RBTM_Change_EraseStageAll", .Text = "Erase Stage Changes"}
+        Me.RBTM_Change_EraseAll = New Elegant.Ui.Button() With {.Name = "RBTM_Change_EraseAll", .Text = "Erase All Changes"}
         Me.PopupMenu20 = New Elegant.Ui.PopupMenu()
-        Me.RBTM_ALL_EC3_2007 = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_EC3_2007", .Text = "ALL EC3 2007"}
-        Me.RBTM_ALL_ASD9 = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_ASD9", .Text = "ALL ASD9"}
-        Me.RBTM_ALL_LRFD13th = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_LRFD13th", .Text = "ALL LRFD13th"}
-        Me.RBTM_ALL_Italian_UNI = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_Italian_UNI", .Text = "ALL Italian UNI"}
-        Me.RBTM_ALL_BS_Steel = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_BS_Steel", .Text = "ALL BS Steel"}
+        Me.RBTM_ALL_EC3_2007 = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_EC3_2007", .Text = "EC3 2007"}
+        Me.RBTM_ALL_ASD9 = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_ASD9", .Text = "ASD 9th"}
+        Me.RBTM_ALL_LRFD13th = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_LRFD13th", .Text = "LRFD 13th"}
+        Me.RBTM_ALL_Italian_UNI = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_Italian_UNI", .Text = "Italian UNI"}
+        Me.RBTM_ALL_BS_Steel = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_BS_Steel", .Text = "BS Steel"}
         Me.RBTM_ALL_Other = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_Other", .Text = "ALL Other", .Visible = False}
         Me.PopupMenu21 = New Elegant.Ui.PopupMenu()
-        Me.RBTM_CONC_E207 = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_E207", .Text = "CONC E207"}
-        Me.RBTM_CONC_ACI2008 = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_ACI2008", .Text = "CONC ACI2008"}
-        Me.RBTM_CONC_EC2_1993 = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_EC2_1993", .Text = "CONC EC2 1993"}
-        Me.RBTM_CONC_ACI2002 = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_ACI2002", .Text = "CONC ACI2002"}
+        Me.RBTM_CONC_E207 = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_E207", .Text = "E207"}
+        Me.RBTM_CONC_ACI2008 = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_ACI2008", .Text = "ACI 2008"}
+        Me.RBTM_CONC_EC2_1993 = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_EC2_1993", .Text = "EC2 1993"}
+        Me.RBTM_CONC_ACI2002 = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_ACI2002", .Text = "ACI 2002"}
         Me.listMeasurementUnits = New Elegant.Ui.ComboBox() With {.Name = "listMeasurementUnits"}
         Me.listMeasurementUnits.Items.AddRange(New Object() {"English Units (kips, ft, inches)", "Metric Units (kN, m, cm)", "Metric Units (N, m, mm)", "Engineering Metric Units (Tons, m, cm)", "Engineering Metric Units (kgf, m, cm)", "Consistent SI (kN, m, m)"})
         Me.listLanguages = New Elegant.Ui.ComboBox() With {.Name = "listLanguages"}
         Me.PopupMenu22 = New Elegant.Ui.PopupMenu()
-        Me.RBTM_Surface_Reset = New Elegant.Ui.Button() With {.Name = "RBTM_Surface_Reset", .Text = "Surface Reset"}
-        Me.RBTM_Surface_LeftLevel = New Elegant.Ui.Button() With {.Name = "RBTM_Surface_LeftLevel", .Text = "Surface LeftLevel"}
-        Me.RBTM_Surface_RightLevel = New Elegant.Ui.Button() With {.Name = "RBTM_Surface_RightLevel", .Text = "Surface RightLevel"}
+        Me.RBTM_Surface_Reset = New Elegant.Ui.Button() With {.Name = "RBTM_Surface_Reset", .Text = "Reset Surface"}
+        Me.RBTM_Surface_LeftLevel = New Elegant.Ui.Button() With {.Name = "RBTM_Surface_LeftLevel", .Text = "Left Level"}
+        Me.RBTM_Surface_RightLevel = New Elegant.Ui.Button() With {.Name = "RBTM_Surface_RightLevel", .Text = "Right Level"}
         Me.RBTM_Surface_Table = New Elegant.Ui.Button() With {.Name = "RBTM_Surface_Table", .Text = "Surface Table"}
-        Me.RBTM_Surface_LeftBench = New Elegant.Ui.Button() With {.Name = "RBTM_Surface_LeftBench", .Text = "Surface LeftBench"}
-        Me.RBTM_Surface_LeftSlope = New Elegant.Ui.Button() With {.Name = "RBTM_Surface_LeftSlope", .Text = "Surface LeftSlope"}
-        Me.RBTM_Surface_RightBench = New Elegant.Ui.Button() With {.Name = "RBTM_Surface_RightBench", .Text = "Surface RightBench"}
+        Me.RBTM_Surface_LeftBench = New Elegant.Ui.Button() With {.Name = "RBTM_Surface_LeftBench", .Text = "Left Bench"}
+        Me.RBTM_Surface_LeftSlope = New Elegant.Ui.Button() With {.Name = "RBTM_Surface_LeftSlope", .Text = "Left Slope"}
+        Me.RBTM_Surface_RightBench = New Elegant.Ui.Button() With {.Name = "RBTM_Surface_RightBench", .Text = "Right Bench"}
     End Sub
 
     Private Sub InitializeComponentPart2()
-        Me.RBTM_Surface_RightSlope = New Elegant.Ui.Button() With {.Name = "RBTM_Surface_RightSlope", .Text = "Surface RightSlope"}
-        Me.RBTM_ALLother_EC3_1993 = New Elegant.Ui.Button() With {.Name = "RBTM_ALLother_EC3_1993", .Text = "ALLother EC3 1993"}
-        Me.RBTM_ALLother_LRFD2nd = New Elegant.Ui.Button() With {.Name = "RBTM_ALLother_LRFD2nd", .Text = "ALLother LRFD2nd"}
-        Me.RBTM_ALLother_LRFD2000 = New Elegant.Ui.Button() With {.Name = "RBTM_ALLother_LRFD2000", .Text = "ALLother LRFD2000"}
-        Me.RBTM_ALLother_AASHTO_ASD = New Elegant.Ui.Button() With {.Name = "RBTM_ALLother_AASHTO_ASD", .Text = "ALLother AASHTO ASD"}
-        Me.RBTM_ALLother_AASHTO_ULT00 = New Elegant.Ui.Button() With {.Name = "RBTM_ALLother_AASHTO_ULT00", .Text = "ALLother AASHTO ULT00"}
+        Me.RBTM_Surface_RightSlope = New Elegant.Ui.Button() With {.Name = "RBTM_Surface_RightSlope", .Text = "Right Slope"}
+        Me.RBTM_ALLother_EC3_1993 = New Elegant.Ui.Button() With {.Name = "RBTM_ALLother_EC3_1993", .Text = "EC3 1993"}
+        Me.RBTM_ALLother_LRFD2nd = New Elegant.Ui.Button() With {.Name = "RBTM_ALLother_LRFD2nd", .Text = "LRFD 2nd"}
+        Me.RBTM_ALLother_LRFD2000 = New Elegant.Ui.Button() With {.Name = "RBTM_ALLother_LRFD2000", .Text = "LRFD 2000"}
+        Me.RBTM_ALLother_AASHTO_ASD = New Elegant.Ui.Button() With {.Name = "RBTM_ALLother_AASHTO_ASD", .Text = "AASHTO ASD"}
+        Me.RBTM_ALLother_AASHTO_ULT00 = New Elegant.Ui.Button() With {.Name = "RBTM_ALLother_AASHTO_ULT00", .Text = "AASHTO Ultimate"}
         Me.Separator12 = New Elegant.Ui.Separator() With {.Name = "Separator12"}
         Me.CHK_UseWall = New System.Windows.Forms.CheckedListBox() With {.Name = "CHK_UseWall", .Location = New System.Drawing.Point(3, 29)}
         Me.PopupMenu23 = New Elegant.Ui.PopupMenu()
-        Me.RTB_Base = New Elegant.Ui.Button() With {.Name = "RTB_Base", .Text = "RTB Base"}
-        Me.RTB_AutoItalian = New Elegant.Ui.Button() With {.Name = "RTB_AutoItalian", .Text = "RTB AutoItalian"}
-        Me.RTB_AutoCanadian = New Elegant.Ui.Button() With {.Name = "RTB_AutoCanadian", .Text = "RTB AutoCanadian"}
-        Me.RTB_AutoToRock = New Elegant.Ui.Button() With {.Name = "RTB_AutoToRock", .Text = "RTB AutoToRock"}
-        Me.RTB_AutoToEL = New Elegant.Ui.Button() With {.Name = "RTB_AutoToEL", .Text = "RTB AutoToEL"}
+        Me.RTB_Base = New Elegant.Ui.Button() With {.Name = "RTB_Base", .Text = "Base"}
+        Me.RTB_AutoItalian = New Elegant.Ui.Button() With {.Name = "RTB_AutoItalian", .Text = "Auto Italian"}
+        Me.RTB_AutoCanadian = New Elegant.Ui.Button() With {.Name = "RTB_AutoCanadian", .Text = "Auto Canadian"}
+        Me.RTB_AutoToRock = New Elegant.Ui.Button() With {.Name = "RTB_AutoToRock", .Text = "Auto to Rock"}
+        Me.RTB_AutoToEL = New Elegant.Ui.Button() With {.Name = "RTB_AutoToEL", .Text = "Auto to Elevation"}
         Me.LAB_L2 = New Elegant.Ui.Label() With {.Name = "LAB_L2", .Text = "L2"}
         Me.LAB_L5 = New Elegant.Ui.Label() With {.Name = "LAB_L5", .Text = "L5"}
         Me.RibbonGroupPanel46 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel46", .Text = "Cost results"}
@@ -420,35 +420,35 @@ Partial Class DeepMainElegant
         Me.RBTM_STR_Standard_1 = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_1", .Text = "US Sizes"}
         Me.RBTM_STR_Standard_2 = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_2", .Text = "EUR Sizes"}
         Me.Panel7 = New Elegant.Ui.Panel() With {.Name = "Panel7"}
-        Me.LAB_W_R = New Elegant.Ui.Label() With {.Name = "LAB_W_R", .Text = "W R"}
-        Me.LAB_W_C = New Elegant.Ui.Label() With {.Name = "LAB_W_C", .Text = "W C"}
-        Me.LAB_W_L = New Elegant.Ui.Label() With {.Name = "LAB_W_L", .Text = "W L"}
+        Me.LAB_W_R = New Elegant.Ui.Label() With {.Name = "LAB_W_R", .Text = "Right"}
+        Me.LAB_W_C = New Elegant.Ui.Label() With {.Name = "LAB_W_C", .Text = "Center"}
+        Me.LAB_W_L = New Elegant.Ui.Label() With {.Name = "LAB_W_L", .Text = "Left"}
         Me.Panel8 = New Elegant.Ui.Panel() With {.Name = "Panel8"}
         Me.Label2 = New Elegant.Ui.Label() With {.Name = "Label2", .Text = "Left EL"}
-        Me.LAB_CenterEL = New Elegant.Ui.Label() With {.Name = "LAB_CenterEL", .Text = "CenterEL"}
+        Me.LAB_CenterEL = New Elegant.Ui.Label() With {.Name = "LAB_CenterEL", .Text = "Center EL"}
         Me.Label8 = New Elegant.Ui.Label() With {.Name = "Label8", .Text = "Right EL"}
         Me.RBTN_Results_Settlement = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Settlement", .Text = "Settlement"}
         Me.RibbonGroup1 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup1", .Text = "Display"}
-        Me.RDROP_Legend = New Elegant.Ui.DropDown() With {.Name = "RDROP_Legend", .Text = "RDROP Legend"}
-        Me.MNU_DIS_MOM_SHEAR = New Elegant.Ui.DropDown() With {.Name = "MNU_DIS_MOM_SHEAR", .Text = "DIS MOM SHEAR"}
-        Me.MNU_DIS_PRESSURES = New Elegant.Ui.DropDown() With {.Name = "MNU_DIS_PRESSURES", .Text = "DIS PRESSURES"}
-        Me.RDROP_DisplayResults = New Elegant.Ui.DropDown() With {.Name = "RDROP_DisplayResults", .Text = "RDROP DisplayResults"}
+        Me.RDROP_Legend = New Elegant.Ui.DropDown() With {.Name = "RDROP_Legend", .Text = "Legend"}
+        Me.MNU_DIS_MOM_SHEAR = New Elegant.Ui.DropDown() With {.Name = "MNU_DIS_MOM_SHEAR", .Text = "Moment and Shear"}
+        Me.MNU_DIS_PRESSURES = New Elegant.Ui.DropDown() With {.Name = "MNU_DIS_PRESSURES", .Text = "Pressures"}
+        Me.RDROP_DisplayResults = New Elegant.Ui.DropDown() With {.Name = "RDROP_DisplayResults", .Text = "Display Results"}
         Me.PopupMenu25 = New Elegant.Ui.PopupMenu()
         Me.PopupMenu26 = New Elegant.Ui.PopupMenu()
-        Me.MNU_LegendOn = New Elegant.Ui.Button() With {.Name = "MNU_LegendOn", .Text = "LegendOn"}
-        Me.MNU_LegendOff = New Elegant.Ui.Button() With {.Name = "MNU_LegendOff", .Text = "LegendOff"}
-        Me.MNU_DIS_M_Lines = New Elegant.Ui.Button() With {.Name = "MNU_DIS_M_Lines", .Text = "DIS M Lines"}
-        Me.MNU_DIS_M_Shade = New Elegant.Ui.Button() With {.Name = "MNU_DIS_M_Shade", .Text = "DIS M Shade"}
+        Me.MNU_LegendOn = New Elegant.Ui.Button() With {.Name = "MNU_LegendOn", .Text = "Legend On"}
+        Me.MNU_LegendOff = New Elegant.Ui.Button() With {.Name = "MNU_LegendOff", .Text = "Legend Off"}
+        Me.MNU_DIS_M_Lines = New Elegant.Ui.Button() With {.Name = "MNU_DIS_M_Lines", .Text = "Lines"}
+        Me.MNU_DIS_M_Shade = New Elegant.Ui.Button() With {.Name = "MNU_DIS_M_Shade", .Text = "Shade"}
         Me.PopupMenu27 = New Elegant.Ui.PopupMenu()
-        Me.MNU_DIS_PRESS_Lines = New Elegant.Ui.Button() With {.Name = "MNU_DIS_PRESS_Lines", .Text = "DIS PRESS Lines"}
-        Me.MNU_DIS_PRESS_LinesArrows = New Elegant.Ui.Button() With {.Name = "MNU_DIS_PRESS_LinesArrows", .Text = "DIS PRESS LinesArrows"}
-        Me.MNU_DIS_PRESS_Fill_Arrows = New Elegant.Ui.Button() With {.Name = "MNU_DIS_PRESS_Fill_Arrows", .Text = "DIS PRESS Fill Arrows"}
-        Me.MNU_DIS_PRESS_Fill = New Elegant.Ui.Button() With {.Name = "MNU_DIS_PRESS_Fill", .Text = "DIS PRESS Fill"}
+        Me.MNU_DIS_PRESS_Lines = New Elegant.Ui.Button() With {.Name = "MNU_DIS_PRESS_Lines", .Text = "Lines"}
+        Me.MNU_DIS_PRESS_LinesArrows = New Elegant.Ui.Button() With {.Name = "MNU_DIS_PRESS_LinesArrows", .Text = "Lines and Arrows"}
+        Me.MNU_DIS_PRESS_Fill_Arrows = New Elegant.Ui.Button() With {.Name = "MNU_DIS_PRESS_Fill_Arrows", .Text = "Fill and Arrows"}
+        Me.MNU_DIS_PRESS_Fill = New Elegant.Ui.Button() With {.Name = "MNU_DIS_PRESS_Fill", .Text = "Fill"}
         Me.PopupMenu28 = New Elegant.Ui.PopupMenu()
-        Me.MNU_DIS_LeftRight = New Elegant.Ui.Button() With {.Name = "MNU_DIS_LeftRight", .Text = "DIS LeftRight"}
-        Me.MNU_DIS_Left = New Elegant.Ui.Button() With {.Name = "MNU_DIS_Left", .Text = "DIS Left"}
-        Me.MNU_DIS_Right = New Elegant.Ui.Button() With {.Name = "MNU_DIS_Right", .Text = "DIS Right"}
-        Me.MNU_DIS_Over = New Elegant.Ui.Button() With {.Name = "MNU_DIS_Over", .Text = "DIS Over"}
+        Me.MNU_DIS_LeftRight = New Elegant.Ui.Button() With {.Name = "MNU_DIS_LeftRight", .Text = "Left and Right"}
+        Me.MNU_DIS_Left = New Elegant.Ui.Button() With {.Name = "MNU_DIS_Left", .Text = "Left"}
+        Me.MNU_DIS_Right = New Elegant.Ui.Button() With {.Name = "MNU_DIS_Right", .Text = "Right"}
+        Me.MNU_DIS_Over = New Elegant.Ui.Button() With {.Name = "MNU_DIS_Over", .Text = "Over"}
         Me.ButtonGroup3 = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroup3"}
         Me.ButtonGroup4 = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroup4"}
         Me.ButtonGroupSeismAx = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroupSeismAx"}
@@ -465,30 +465,30 @@ Partial Class DeepMainElegant
         Me.ButtonGroupWallEmb = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroupWallEmb"}
         Me.LabelOptimizeWallEmb = New Elegant.Ui.Label() With {.Name = "LabelOptimizeWallEmb", .Text = "LabelOptimizeWallEmb"}
         Me.Separator29 = New Elegant.Ui.Separator() With {.Name = "Separator29"}
-        Me.TOG_DisplayRatiosAsDiagrams = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DisplayRatiosAsDiagrams", .Text = "DisplayRatiosAsDiagrams"}
-        Me.RBTM_ALL_NTC_2008 = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_NTC_2008", .Text = "ALL NTC 2008"}
+        Me.TOG_DisplayRatiosAsDiagrams = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DisplayRatiosAsDiagrams", .Text = "Ratios as Diagrams"}
+        Me.RBTM_ALL_NTC_2008 = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_NTC_2008", .Text = "NTC 2008"}
         Me.Separator30 = New Elegant.Ui.Separator() With {.Name = "Separator30"}
         Me.Separator31 = New Elegant.Ui.Separator() With {.Name = "Separator31"}
-        Me.RBTM_CONC_NTC2008 = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_NTC2008", .Text = "CONC NTC2008"}
+        Me.RBTM_CONC_NTC2008 = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_NTC2008", .Text = "NTC 2008"}
         Me.Separator32 = New Elegant.Ui.Separator() With {.Name = "Separator32"}
         Me.autosaveTimer = New System.Windows.Forms.Timer()
-        Me.RBTM_EQ_PAR_Auto = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_PAR_Auto", .Text = "EQ PAR Auto", .Tag = -1}
+        Me.RBTM_EQ_PAR_Auto = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_PAR_Auto", .Text = "Auto", .Tag = -1}
         Me.ColumnHeader1 = New System.Windows.Forms.ColumnHeader() With {.Name = "ColumnHeader1"}
         Me.BTN_CloseProgram = New Elegant.Ui.Button() With {.Name = "BTN_CloseProgram", .Text = "CloseProgram"}
         Me.RibbonGroup6 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup6", .Text = "Wall checks"}
-        Me.BTN_WhatIsNew = New Elegant.Ui.Button() With {.Name = "BTN_WhatIsNew", .Text = "WhatIsNew"}
+        Me.BTN_WhatIsNew = New Elegant.Ui.Button() With {.Name = "BTN_WhatIsNew", .Text = "What's New"}
         Me.ProgressBar1 = New System.Windows.Forms.ProgressBar() With {.Name = "ProgressBar1", .Location = New System.Drawing.Point(3, 55)}
         Me.recentDocumentControl = New Elegant.Ui.RecentDocumentsControl() With {.Name = "recentDocumentControl"}
-        Me.BTN_EditMaxPassivePressureLimit = New Elegant.Ui.Button() With {.Name = "BTN_EditMaxPassivePressureLimit", .Text = "EditMaxPassivePressureLimit"}
+        Me.BTN_EditMaxPassivePressureLimit = New Elegant.Ui.Button() With {.Name = "BTN_EditMaxPassivePressureLimit", .Text = "Max Passive Pressure"}
         Me.Separator33 = New Elegant.Ui.Separator() With {.Name = "Separator33"}
-        Me.BTN_DoNotPerformWallSTR = New Elegant.Ui.ToggleButton() With {.Name = "BTN_DoNotPerformWallSTR", .Text = "DoNotPerformWallSTR"}
+        Me.BTN_DoNotPerformWallSTR = New Elegant.Ui.ToggleButton() With {.Name = "BTN_DoNotPerformWallSTR", .Text = "No Wall Checks"}
         Me.Separator34 = New Elegant.Ui.Separator() With {.Name = "Separator34"}
-        Me.BTN_HighSeismicCriteria = New Elegant.Ui.ToggleButton() With {.Name = "BTN_HighSeismicCriteria", .Text = "HighSeismicCriteria"}
+        Me.BTN_HighSeismicCriteria = New Elegant.Ui.ToggleButton() With {.Name = "BTN_HighSeismicCriteria", .Text = "High Seismic Criteria"}
         Me.RGROUP_PARATIE_FS = New Elegant.Ui.RibbonGroup() With {.Name = "RGROUP_PARATIE_FS", .Text = "Safety factors"}
         Me.CHK_UseParatieConventionalFS = New Elegant.Ui.CheckBox() With {.Name = "CHK_UseParatieConventionalFS", .Text = "UseParatieConventionalFS"}
-        Me.BTN_recentFiles = New Elegant.Ui.DropDown() With {.Name = "BTN_recentFiles", .Text = "recentFiles"}
+        Me.BTN_recentFiles = New Elegant.Ui.DropDown() With {.Name = "BTN_recentFiles", .Text = "Recent Files"}
         Me.RecentFilesPopup = New Elegant.Ui.ApplicationMenuRightPanePopupMenu()
-        Me.BTN_OpenHelpManual = New Elegant.Ui.Button() With {.Name = "BTN_OpenHelpManual", .Text = "OpenHelpManual"}
+        Me.BTN_OpenHelpManual = New Elegant.Ui.Button() With {.Name = "BTN_OpenHelpManual", .Text = "Help Manual"}
         Me.RibbonGroup14 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup14", .Text = "Comments"}
         Me.Button2 = New Elegant.Ui.Button() With {.Name = "Button2", .Text = "About"}
         Me.Button3 = New Elegant.Ui.Button() With {.Name = "Button3", .Text = "System Info", .Tag = "1"}
@@ -505,15 +505,15 @@ Partial Class DeepMainElegant
         Me.Separator37 = New Elegant.Ui.Separator() With {.Name = "Separator37"}
         Me.TOG_KaC2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_KaC2", .Text = "KaC2"}
         Me.TOG_KpC2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_KpC2", .Text = "KpC2"}
-        Me.BTN_OpenDocsWeb = New Elegant.Ui.Button() With {.Name = "BTN_OpenDocsWeb", .Text = "OpenDocsWeb"}
-        Me.BTN_VisitGeologismiki = New Elegant.Ui.Button() With {.Name = "BTN_VisitGeologismiki", .Text = "VisitGeologismiki"}
+        Me.BTN_OpenDocsWeb = New Elegant.Ui.Button() With {.Name = "BTN_OpenDocsWeb", .Text = "Online Docs"}
+        Me.BTN_VisitGeologismiki = New Elegant.Ui.Button() With {.Name = "BTN_VisitGeologismiki", .Text = "Visit Geologismiki"}
         Me.RibbonGroup15 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup15", .Text = "Examples and manuals"}
-        Me.BTN_OpenExamplesClassic = New Elegant.Ui.Button() With {.Name = "BTN_OpenExamplesClassic", .Text = "OpenExamplesClassic"}
-        Me.BTN_OpenExamplesNL = New Elegant.Ui.Button() With {.Name = "BTN_OpenExamplesNL", .Text = "OpenExamplesNL"}
+        Me.BTN_OpenExamplesClassic = New Elegant.Ui.Button() With {.Name = "BTN_OpenExamplesClassic", .Text = "Examples"}
+        Me.BTN_OpenExamplesNL = New Elegant.Ui.Button() With {.Name = "BTN_OpenExamplesNL", .Text = "Non-linear Examples"}
         Me.ButtonGroup11 = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroup11"}
-        Me.CHK_IgnoreComments = New Elegant.Ui.CheckBox() With {.Name = "CHK_IgnoreComments", .Text = "IgnoreComments"}
-        Me.LAB_CommentsParatie = New Elegant.Ui.Label() With {.Name = "LAB_CommentsParatie", .Text = "CommentsParatie"}
-        Me.BTN_OpenTheoryMan = New Elegant.Ui.Button() With {.Name = "BTN_OpenTheoryMan", .Text = "OpenTheoryMan"}
+        Me.CHK_IgnoreComments = New Elegant.Ui.CheckBox() With {.Name = "CHK_IgnoreComments", .Text = "Ignore Comments"}
+        Me.LAB_CommentsParatie = New Elegant.Ui.Label() With {.Name = "LAB_CommentsParatie", .Text = "Paratie file comments"}
+        Me.BTN_OpenTheoryMan = New Elegant.Ui.Button() With {.Name = "BTN_OpenTheoryMan", .Text = "Theory Manual"}
         Me.RibbonTabPageOptimize = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPageOptimize", .Text = "Optimize"}
         Me.RibbonGroup17 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup17", .Text = "Support design"}
         Me.BTN_DES_Support = New Elegant.Ui.ToggleButton() With {.Name = "BTN_DES_Support", .Text = "DES Support"}
@@ -521,22 +521,22 @@ Partial Class DeepMainElegant
         Me.RibbonGroup18 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup18", .Text = "Redesign"}
         Me.BTN_Redesign_Options = New Elegant.Ui.Button() With {.Name = "BTN_Redesign_Options", .Text = "Redesign Options"}
         Me.BTN_WedgeOptions = New Elegant.Ui.Button() With {.Name = "BTN_WedgeOptions", .Text = "WedgeOptions"}
-        Me.BTN_CustomLayers = New Elegant.Ui.SplitButton() With {.Name = "BTN_CustomLayers", .Text = "CustomLayers"}
+        Me.BTN_CustomLayers = New Elegant.Ui.SplitButton() With {.Name = "BTN_CustomLayers", .Text = "Custom Layers"}
         Me.PopupMenu37 = New Elegant.Ui.PopupMenu()
-        Me.TOG_customLayers = New Elegant.Ui.ToggleButton() With {.Name = "TOG_customLayers", .Text = "customLayers"}
-        Me.BTN_ResetCustomLayers = New Elegant.Ui.Button() With {.Name = "BTN_ResetCustomLayers", .Text = "ResetCustomLayers"}
-        Me.TOG_DrawCustomLayerLine = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawCustomLayerLine", .Text = "DrawCustomLayerLine"}
-        Me.RBTN_SlopeShowALL = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_SlopeShowALL", .Text = "SlopeShowALL"}
-        Me.DRP_SlopeOther = New Elegant.Ui.DropDown() With {.Name = "DRP_SlopeOther", .Text = "SlopeOther"}
+        Me.TOG_customLayers = New Elegant.Ui.ToggleButton() With {.Name = "TOG_customLayers", .Text = "Use Custom Layers"}
+        Me.BTN_ResetCustomLayers = New Elegant.Ui.Button() With {.Name = "BTN_ResetCustomLayers", .Text = "Reset Custom Layers"}
+        Me.TOG_DrawCustomLayerLine = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawCustomLayerLine", .Text = "Draw Custom Layer Line"}
+        Me.RBTN_SlopeShowALL = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_SlopeShowALL", .Text = "Show All Surfaces"}
+        Me.DRP_SlopeOther = New Elegant.Ui.DropDown() With {.Name = "DRP_SlopeOther", .Text = "Slope Display"}
         Me.PopupMenu38 = New Elegant.Ui.PopupMenu()
-        Me.TOG_SlopeArrows = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SlopeArrows", .Text = "SlopeArrows"}
-        Me.TOG_SlopeShowNormal = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SlopeShowNormal", .Text = "SlopeShowNormal"}
-        Me.TOG_SlopeShowWater = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SlopeShowWater", .Text = "SlopeShowWater"}
-        Me.TOG_SlopeShowShear = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SlopeShowShear", .Text = "SlopeShowShear"}
-        Me.TOG_SlopeShowSelected = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SlopeShowSelected", .Text = "SlopeShowSelected"}
-        Me.TOG_SlopeShowSliceVals = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SlopeShowSliceVals", .Text = "SlopeShowSliceVals"}
-        Me.TOG_SlopeShowInterslice = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SlopeShowInterslice", .Text = "SlopeShowInterslice"}
-        Me.TOG_SlopeShowCoord = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SlopeShowCoord", .Text = "SlopeShowCoord"}
+        Me.TOG_SlopeArrows = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SlopeArrows", .Text = "Arrows"}
+        Me.TOG_SlopeShowNormal = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SlopeShowNormal", .Text = "Normal Forces"}
+        Me.TOG_SlopeShowWater = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SlopeShowWater", .Text = "Water Forces"}
+        Me.TOG_SlopeShowShear = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SlopeShowShear", .Text = "Shear Forces"}
+        Me.TOG_SlopeShowSelected = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SlopeShowSelected", .Text = "Selected Surface"}
+        Me.TOG_SlopeShowSliceVals = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SlopeShowSliceVals", .Text = "Slice Values"}
+        Me.TOG_SlopeShowInterslice = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SlopeShowInterslice", .Text = "Interslice Forces"}
+        Me.TOG_SlopeShowCoord = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SlopeShowCoord", .Text = "Coordinates"}
         Me.Group_GEO_OPT = New Elegant.Ui.RibbonGroup() With {.Name = "Group_GEO_OPT", .Text = "Geotechnical design"}
         Me.TOG_AutoDes_GEO_TB = New Elegant.Ui.ToggleButton() With {.Name = "TOG_AutoDes_GEO_TB", .Text = "AutoDes GEO TB"}
         Me.TOG_AutoDesignWall = New Elegant.Ui.ToggleButton() With {.Name = "TOG_AutoDesignWall", .Text = "AutoDesignWall"}
@@ -548,62 +548,62 @@ Partial Class DeepMainElegant
         Me.LabelPerformGlobalStability = New Elegant.Ui.Label() With {.Name = "LabelPerformGlobalStability", .Text = "LabelPerformGlobalStability"}
         Me.RBTN_Slope_Options = New Elegant.Ui.Button() With {.Name = "RBTN_Slope_Options", .Text = "Slope Options"}
         Me.Separator42 = New Elegant.Ui.Separator() With {.Name = "Separator42"}
-        Me.BTN_SLP_ANALYSIS_OPT = New Elegant.Ui.SplitButton() With {.Name = "BTN_SLP_ANALYSIS_OPT", .Text = "SLP ANALYSIS OPT"}
+        Me.BTN_SLP_ANALYSIS_OPT = New Elegant.Ui.SplitButton() With {.Name = "BTN_SLP_ANALYSIS_OPT", .Text = "Analysis Method"}
         Me.Separator39 = New Elegant.Ui.Separator() With {.Name = "Separator39"}
-        Me.BTN_SlopeSurfaceType = New Elegant.Ui.SplitButton() With {.Name = "BTN_SlopeSurfaceType", .Text = "SlopeSurfaceType"}
-        Me.BTN_SLP_CENTER_OPT = New Elegant.Ui.SplitButton() With {.Name = "BTN_SLP_CENTER_OPT", .Text = "SLP CENTER OPT"}
-        Me.BTN_SLP_RAD_OPT = New Elegant.Ui.SplitButton() With {.Name = "BTN_SLP_RAD_OPT", .Text = "SLP RAD OPT"}
+        Me.BTN_SlopeSurfaceType = New Elegant.Ui.SplitButton() With {.Name = "BTN_SlopeSurfaceType", .Text = "Surface Type"}
+        Me.BTN_SLP_CENTER_OPT = New Elegant.Ui.SplitButton() With {.Name = "BTN_SLP_CENTER_OPT", .Text = "Center Options"}
+        Me.BTN_SLP_RAD_OPT = New Elegant.Ui.SplitButton() With {.Name = "BTN_SLP_RAD_OPT", .Text = "Radius Options"}
         Me.Separator40 = New Elegant.Ui.Separator() With {.Name = "Separator40"}
-        Me.TOG_SLOPE_Rsingle = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_Rsingle", .Text = "SLOPE Rsingle"}
-        Me.TOG_SLOPE_RADIUS_2P = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_RADIUS_2P", .Text = "SLOPE RADIUS 2P"}
-        Me.TOG_SLOPE_RECT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_RECT", .Text = "SLOPE RECT"}
-        Me.TOG_DrawUserSlope = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawUserSlope", .Text = "DrawUserSlope"}
-        Me.TOG_SlopeDrawBlockPTS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SlopeDrawBlockPTS", .Text = "SlopeDrawBlockPTS"}
-        Me.TOG_Slope_PickCenter = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Slope_PickCenter", .Text = "Slope PickCenter"}
+        Me.TOG_SLOPE_Rsingle = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_Rsingle", .Text = "Single Radius"}
+        Me.TOG_SLOPE_RADIUS_2P = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_RADIUS_2P", .Text = "Radius from 2 Points"}
+        Me.TOG_SLOPE_RECT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_RECT", .Text = "Center Grid"}
+        Me.TOG_DrawUserSlope = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawUserSlope", .Text = "Draw User Surface"}
+        Me.TOG_SlopeDrawBlockPTS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SlopeDrawBlockPTS", .Text = "Draw Block Points"}
+        Me.TOG_Slope_PickCenter = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Slope_PickCenter", .Text = "Pick Center"}
         Me.PopupMenu33 = New Elegant.Ui.PopupMenu()
-        Me.TOG_SLP_ANAL_MP = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLP_ANAL_MP", .Text = "SLP ANAL MP"}
-        Me.TOG_SLP_ANAL_SPENCER = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLP_ANAL_SPENCER", .Text = "SLP ANAL SPENCER"}
-        Me.TOG_StoreIntermediateSurfaces = New Elegant.Ui.ToggleButton() With {.Name = "TOG_StoreIntermediateSurfaces", .Text = "StoreIntermediateSurfaces"}
+        Me.TOG_SLP_ANAL_MP = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLP_ANAL_MP", .Text = "Morgenstern-Price"}
+        Me.TOG_SLP_ANAL_SPENCER = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLP_ANAL_SPENCER", .Text = "Spencer"}
+        Me.TOG_StoreIntermediateSurfaces = New Elegant.Ui.ToggleButton() With {.Name = "TOG_StoreIntermediateSurfaces", .Text = "Store Intermediate Surfaces"}
         Me.Separator41 = New Elegant.Ui.Separator() With {.Name = "Separator41"}
         Me.PopupMenu34 = New Elegant.Ui.PopupMenu()
-        Me.BTN_SLP_CENTER_RECT = New Elegant.Ui.Button() With {.Name = "BTN_SLP_CENTER_RECT", .Text = "SLP CENTER RECT"}
+        Me.BTN_SLP_CENTER_RECT = New Elegant.Ui.Button() With {.Name = "BTN_SLP_CENTER_RECT", .Text = "Center Grid"}
         Me.PopupMenu35 = New Elegant.Ui.PopupMenu()
-        Me.BTN_SLP_SUR_CIRCULAR = New Elegant.Ui.Button() With {.Name = "BTN_SLP_SUR_CIRCULAR", .Text = "SLP SUR CIRCULAR"}
-        Me.BTN_SLP_SUR_CIRC_ACTW = New Elegant.Ui.Button() With {.Name = "BTN_SLP_SUR_CIRC_ACTW", .Text = "SLP SUR CIRC ACTW"}
-        Me.BTN_SLP_SUR_CIRC_PASW = New Elegant.Ui.ToggleButton() With {.Name = "BTN_SLP_SUR_CIRC_PASW", .Text = "SLP SUR CIRC PASW"}
-        Me.BTN_SLP_SUR_CIRC_ACTPASW = New Elegant.Ui.Button() With {.Name = "BTN_SLP_SUR_CIRC_ACTPASW", .Text = "SLP SUR CIRC ACTPASW"}
+        Me.BTN_SLP_SUR_CIRCULAR = New Elegant.Ui.Button() With {.Name = "BTN_SLP_SUR_CIRCULAR", .Text = "Circular"}
+        Me.BTN_SLP_SUR_CIRC_ACTW = New Elegant.Ui.Button() With {.Name = "BTN_SLP_SUR_CIRC_ACTW", .Text = "Circular, Active Wall"}
+        Me.BTN_SLP_SUR_CIRC_PASW = New Elegant.Ui.ToggleButton() With {.Name = "BTN_SLP_SUR_CIRC_PASW", .Text = "Circular, Passive Wall"}
+        Me.BTN_SLP_SUR_CIRC_ACTPASW = New Elegant.Ui.Button() With {.Name = "BTN_SLP_SUR_CIRC_ACTPASW", .Text = "Circular, Active and Passive Wall"}
         Me.Button6 = New Elegant.Ui.Button() With {.Name = "Button6", .Text = "Button6", .Visible = False}
-        Me.BTN_SLP_SUR_USER = New Elegant.Ui.Button() With {.Name = "BTN_SLP_SUR_USER", .Text = "SLP SUR USER"}
-        Me.BTN_SLP_CENTER_PT = New Elegant.Ui.Button() With {.Name = "BTN_SLP_CENTER_PT", .Text = "SLP CENTER PT"}
+        Me.BTN_SLP_SUR_USER = New Elegant.Ui.Button() With {.Name = "BTN_SLP_SUR_USER", .Text = "User Surface"}
+        Me.BTN_SLP_CENTER_PT = New Elegant.Ui.Button() With {.Name = "BTN_SLP_CENTER_PT", .Text = "Center Point"}
         Me.Separator44 = New Elegant.Ui.Separator() With {.Name = "Separator44"}
-        Me.BTN_SLP_CENTER_RECT_REL = New Elegant.Ui.ToggleButton() With {.Name = "BTN_SLP_CENTER_RECT_REL", .Text = "SLP CENTER RECT REL"}
-        Me.BTN_SLP_CENTER_PT_REL = New Elegant.Ui.Button() With {.Name = "BTN_SLP_CENTER_PT_REL", .Text = "SLP CENTER PT REL"}
+        Me.BTN_SLP_CENTER_RECT_REL = New Elegant.Ui.ToggleButton() With {.Name = "BTN_SLP_CENTER_RECT_REL", .Text = "Relative Center Grid"}
+        Me.BTN_SLP_CENTER_PT_REL = New Elegant.Ui.Button() With {.Name = "BTN_SLP_CENTER_PT_REL", .Text = "Relative Center Point"}
         Me.PopupMenu36 = New Elegant.Ui.PopupMenu()
-        Me.BTN_SLP_RAD_SINGLE = New Elegant.Ui.Button() With {.Name = "BTN_SLP_RAD_SINGLE", .Text = "SLP RAD SINGLE"}
-        Me.BTN_SLP_RAD_2P = New Elegant.Ui.Button() With {.Name = "BTN_SLP_RAD_2P", .Text = "SLP RAD 2P"}
-        Me.BTN_SLP_RAD_2VAL = New Elegant.Ui.Button() With {.Name = "BTN_SLP_RAD_2VAL", .Text = "SLP RAD 2VAL"}
+        Me.BTN_SLP_RAD_SINGLE = New Elegant.Ui.Button() With {.Name = "BTN_SLP_RAD_SINGLE", .Text = "Single Radius"}
+        Me.BTN_SLP_RAD_2P = New Elegant.Ui.Button() With {.Name = "BTN_SLP_RAD_2P", .Text = "Radii Between 2 Points"}
+        Me.BTN_SLP_RAD_2VAL = New Elegant.Ui.Button() With {.Name = "BTN_SLP_RAD_2VAL", .Text = "Radii Between 2 Values"}
         Me.Ribbon_SLP_Draw = New Elegant.Ui.RibbonGroup() With {.Name = "Ribbon_SLP_Draw", .Text = "Slip surfaces"}
-        Me.BTN_SLP_SUR_BLOCK = New Elegant.Ui.Button() With {.Name = "BTN_SLP_SUR_BLOCK", .Text = "SLP SUR BLOCK"}
+        Me.BTN_SLP_SUR_BLOCK = New Elegant.Ui.Button() With {.Name = "BTN_SLP_SUR_BLOCK", .Text = "Block Surface"}
         Me.RibbonGroup20 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup20", .Text = "Slope display"}
         Me.Ribbon_SlopeCode = New Elegant.Ui.RibbonGroup() With {.Name = "Ribbon_SlopeCode", .Text = "Slope code"}
         Me.Panel11 = New Elegant.Ui.Panel() With {.Name = "Panel11"}
         Me.LAB_SlopeCode = New Elegant.Ui.Label() With {.Name = "LAB_SlopeCode", .Text = "SlopeCode"}
         Me.ButtonGroup12 = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroup12"}
-        Me.CHK_UseSlopeCode = New Elegant.Ui.CheckBox() With {.Name = "CHK_UseSlopeCode", .Text = "UseSlopeCode"}
+        Me.CHK_UseSlopeCode = New Elegant.Ui.CheckBox() With {.Name = "CHK_UseSlopeCode", .Text = "Use Slope Code"}
         Me.Label12 = New Elegant.Ui.Label() With {.Name = "Label12", .Text = "Slope Code"}
         Me.Separator7 = New Elegant.Ui.Separator() With {.Name = "Separator7"}
-        Me.BTN_SelectSlopeCode = New Elegant.Ui.Button() With {.Name = "BTN_SelectSlopeCode", .Text = "SelectSlopeCode"}
+        Me.BTN_SelectSlopeCode = New Elegant.Ui.Button() With {.Name = "BTN_SelectSlopeCode", .Text = "Select Slope Code"}
         Me.PopupMenu29 = New Elegant.Ui.PopupMenu()
-        Me.BTN_SCODES_GEN_EUR07 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_EUR07", .Text = "SCODES GEN EUR07"}
+        Me.BTN_SCODES_GEN_EUR07 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_EUR07", .Text = "EC7-07"}
         Me.Separator22 = New Elegant.Ui.Separator() With {.Name = "Separator22"}
-        Me.BTN_SCODES_GEN_DM08 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_DM08", .Text = "SCODES GEN DM08"}
+        Me.BTN_SCODES_GEN_DM08 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_DM08", .Text = "DM08 Italy"}
         Me.RibbonGroup21 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup21", .Text = "Soil nails"}
         Me.PopupMenu39 = New Elegant.Ui.PopupMenu()
-        Me.BTN_NailsIncludeShear = New Elegant.Ui.Button() With {.Name = "BTN_NailsIncludeShear", .Text = "NailsIncludeShear"}
-        Me.BTN_NailsIgnoreShear = New Elegant.Ui.Button() With {.Name = "BTN_NailsIgnoreShear", .Text = "NailsIgnoreShear"}
+        Me.BTN_NailsIncludeShear = New Elegant.Ui.Button() With {.Name = "BTN_NailsIncludeShear", .Text = "Nails Include Shear"}
+        Me.BTN_NailsIgnoreShear = New Elegant.Ui.Button() With {.Name = "BTN_NailsIgnoreShear", .Text = "Nails Ignore Shear"}
         Me.Separator46 = New Elegant.Ui.Separator() With {.Name = "Separator46"}
-        Me.BTN_SoilNails_External = New Elegant.Ui.Button() With {.Name = "BTN_SoilNails_External", .Text = "SoilNails External"}
-        Me.BTN_SoilNails_Internal = New Elegant.Ui.Button() With {.Name = "BTN_SoilNails_Internal", .Text = "SoilNails Internal"}
+        Me.BTN_SoilNails_External = New Elegant.Ui.Button() With {.Name = "BTN_SoilNails_External", .Text = "External Nail Stability"}
+        Me.BTN_SoilNails_Internal = New Elegant.Ui.Button() With {.Name = "BTN_SoilNails_Internal", .Text = "Internal Nail Stability"}
         Me.BTN_TableSoilNails = New Elegant.Ui.SplitButton() With {.Name = "BTN_TableSoilNails", .Text = "TableSoilNails"}
         Me.Separator47 = New Elegant.Ui.Separator() With {.Name = "Separator47"}
         Me.BTN_RepositionNails = New Elegant.Ui.Button() With {.Name = "BTN_RepositionNails", .Text = "RepositionNails"}
@@ -615,41 +615,41 @@ Partial Class DeepMainElegant
         Me.Separator49 = New Elegant.Ui.Separator() With {.Name = "Separator49"}
         Me.BTN_NailsErase = New Elegant.Ui.Button() With {.Name = "BTN_NailsErase", .Text = "NailsErase"}
         Me.RibbonGroup22 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup22", .Text = "Import"}
-        Me.BTN_ImportDXF = New Elegant.Ui.SplitButton() With {.Name = "BTN_ImportDXF", .Text = "ImportDXF"}
+        Me.BTN_ImportDXF = New Elegant.Ui.SplitButton() With {.Name = "BTN_ImportDXF", .Text = "Import DXF"}
         Me.BTN_CPT = New Elegant.Ui.SplitButton() With {.Name = "BTN_CPT", .Text = "CPT"}
         Me.PopupMenu40 = New Elegant.Ui.PopupMenu()
-        Me.BTN_ImportGeologismiki = New Elegant.Ui.Button() With {.Name = "BTN_ImportGeologismiki", .Text = "ImportGeologismiki"}
-        Me.BTN_ExtractCPTtoBorings = New Elegant.Ui.Button() With {.Name = "BTN_ExtractCPTtoBorings", .Text = "ExtractCPTtoBorings"}
+        Me.BTN_ImportGeologismiki = New Elegant.Ui.Button() With {.Name = "BTN_ImportGeologismiki", .Text = "Import CPT"}
+        Me.BTN_ExtractCPTtoBorings = New Elegant.Ui.Button() With {.Name = "BTN_ExtractCPTtoBorings", .Text = "CPT to Borings"}
         Me.Button4 = New Elegant.Ui.Button() With {.Name = "Button4", .Text = "CPT Logs"}
         Me.RibbonGroup23 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup23", .Text = "Save and open"}
         Me.DropSave = New Elegant.Ui.DropDown() With {.Name = "DropSave", .Text = "Save"}
         Me.PopupMenu41 = New Elegant.Ui.PopupMenu()
         Me.DropOpen = New Elegant.Ui.DropDown() With {.Name = "DropOpen", .Text = "Open"}
         Me.PopupMenu42 = New Elegant.Ui.PopupMenu()
-        Me.BTN_Save2 = New Elegant.Ui.Button() With {.Name = "BTN_Save2", .Text = "Save2"}
-        Me.BTN_Open2 = New Elegant.Ui.Button() With {.Name = "BTN_Open2", .Text = "Open2"}
-        Me.SPL_AdvancedNLoptions = New Elegant.Ui.SplitButton() With {.Name = "SPL_AdvancedNLoptions", .Text = "SPL AdvancedNLoptions"}
+        Me.BTN_Save2 = New Elegant.Ui.Button() With {.Name = "BTN_Save2", .Text = "Save"}
+        Me.BTN_Open2 = New Elegant.Ui.Button() With {.Name = "BTN_Open2", .Text = "Open"}
+        Me.SPL_AdvancedNLoptions = New Elegant.Ui.SplitButton() With {.Name = "SPL_AdvancedNLoptions", .Text = "Advanced Options"}
         Me.PopupMenu43 = New Elegant.Ui.PopupMenu()
-        Me.TOG_AdjustKoWithFR = New Elegant.Ui.ToggleButton() With {.Name = "TOG_AdjustKoWithFR", .Text = "AdjustKoWithFR"}
+        Me.TOG_AdjustKoWithFR = New Elegant.Ui.ToggleButton() With {.Name = "TOG_AdjustKoWithFR", .Text = "Adjust Ko with Friction"}
         Me.TOG_UseActualKaKPinParatie = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UseActualKaKPinParatie", .Text = "UseActualKaKPinParatie"}
         Me.Separator51 = New Elegant.Ui.Separator() With {.Name = "Separator51"}
-        Me.TOG_AllowSlaveTension = New Elegant.Ui.ToggleButton() With {.Name = "TOG_AllowSlaveTension", .Text = "AllowSlaveTension"}
+        Me.TOG_AllowSlaveTension = New Elegant.Ui.ToggleButton() With {.Name = "TOG_AllowSlaveTension", .Text = "Allow Slave Tension"}
         Me.Ribbon_SlopeCalculate = New Elegant.Ui.RibbonGroup() With {.Name = "Ribbon_SlopeCalculate", .Text = "Calculate slope"}
-        Me.BTN_SlopeCalculate = New Elegant.Ui.Button() With {.Name = "BTN_SlopeCalculate", .Text = "SlopeCalculate"}
+        Me.BTN_SlopeCalculate = New Elegant.Ui.Button() With {.Name = "BTN_SlopeCalculate", .Text = "Calculate Slope"}
         Me.Separator52 = New Elegant.Ui.Separator() With {.Name = "Separator52"}
         Me.btnWater = New Elegant.Ui.SplitButton() With {.Name = "btnWater", .Text = "Water"}
         Me.PopupMenu44 = New Elegant.Ui.PopupMenu()
-        Me.TOG_DrawGWT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawGWT", .Text = "DrawGWT"}
-        Me.TOG_DrawPorePressureLine = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawPorePressureLine", .Text = "DrawPorePressureLine"}
+        Me.TOG_DrawGWT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawGWT", .Text = "Draw Water Table"}
+        Me.TOG_DrawPorePressureLine = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawPorePressureLine", .Text = "Draw Pore Pressure Line"}
         Me.Separator53 = New Elegant.Ui.Separator() With {.Name = "Separator53"}
-        Me.RBTN_Water_DefineUserPress = New Elegant.Ui.Button() With {.Name = "RBTN_Water_DefineUserPress", .Text = "Water DefineUserPress"}
+        Me.RBTN_Water_DefineUserPress = New Elegant.Ui.Button() With {.Name = "RBTN_Water_DefineUserPress", .Text = "Define User Pressures"}
         Me.Separator54 = New Elegant.Ui.Separator() With {.Name = "Separator54"}
-        Me.TOG_UseWaterLiner = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UseWaterLiner", .Text = "UseWaterLiner"}
-        Me.BTN_IntegrityCheck = New Elegant.Ui.Button() With {.Name = "BTN_IntegrityCheck", .Text = "IntegrityCheck"}
+        Me.TOG_UseWaterLiner = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UseWaterLiner", .Text = "Use Water Liner"}
+        Me.BTN_IntegrityCheck = New Elegant.Ui.Button() With {.Name = "BTN_IntegrityCheck", .Text = "Integrity Check"}
         Me.Separator55 = New Elegant.Ui.Separator() With {.Name = "Separator55"}
-        Me.TOG_FR_OnClays1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FR_OnClays1", .Text = "FR OnClays1"}
+        Me.TOG_FR_OnClays1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FR_OnClays1", .Text = "Flow on Clays, Wall 1"}
         Me.Separator56 = New Elegant.Ui.Separator() With {.Name = "Separator56"}
-        Me.TOG_FR_OnClays2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FR_OnClays2", .Text = "FR OnClays2"}
+        Me.TOG_FR_OnClays2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FR_OnClays2", .Text = "Flow on Clays, Wall 2"}
         Me.DROP_CF_Table = New Elegant.Ui.DropDown() With {.Name = "DROP_CF_Table", .Text = "Soil Table"}
         Me.PopupMenu4 = New Elegant.Ui.PopupMenu()
         Me.TOG_CF_TAB_0 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CF_TAB_0", .Text = "Table Top Left", .Tag = 0}
@@ -657,20 +657,20 @@ Partial Class DeepMainElegant
         Me.TOG_CF_TAB_2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CF_TAB_2", .Text = "Table Bottom Right", .Tag = 2}
         Me.TOG_CF_TAB_3 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CF_TAB_3", .Text = "Table Bottom Left", .Tag = 3}
         Me.Separator57 = New Elegant.Ui.Separator() With {.Name = "Separator57"}
-        Me.TOG_CustomResultAxisPos = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CustomResultAxisPos", .Text = "CustomResultAxisPos"}
+        Me.TOG_CustomResultAxisPos = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CustomResultAxisPos", .Text = "Custom Axis Position"}
         Me.NUM_ResultAxesZ = New Elegant.Ui.NumericUpDown() With {.Name = "NUM_ResultAxesZ", .DecimalPlaces = 3}
         Me.Ribbon_Scracth = New Elegant.Ui.RibbonGroup() With {.Name = "Ribbon_Scracth", .Text = "Scratch"}
-        Me.BTN_OpenScratch = New Elegant.Ui.Button() With {.Name = "BTN_OpenScratch", .Text = "OpenScratch"}
+        Me.BTN_OpenScratch = New Elegant.Ui.Button() With {.Name = "BTN_OpenScratch", .Text = "Open Scratch"}
         Me.Separator58 = New Elegant.Ui.Separator() With {.Name = "Separator58"}
-        Me.BTN_SCODES_GEN_XP94 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_XP94", .Text = "SCODES GEN XP94"}
+        Me.BTN_SCODES_GEN_XP94 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_XP94", .Text = "XP P94"}
         Me.Separator59 = New Elegant.Ui.Separator() With {.Name = "Separator59"}
-        Me.BTN_SCODES_GEN_GR = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_GR", .Text = "SCODES GEN GR"}
+        Me.BTN_SCODES_GEN_GR = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_GR", .Text = "Greek"}
         Me.Separator60 = New Elegant.Ui.Separator() With {.Name = "Separator60"}
-        Me.BTN_SCODES_GEN_DIN = New Elegant.Ui.ToggleButton() With {.Name = "BTN_SCODES_GEN_DIN", .Text = "SCODES GEN DIN"}
+        Me.BTN_SCODES_GEN_DIN = New Elegant.Ui.ToggleButton() With {.Name = "BTN_SCODES_GEN_DIN", .Text = "DIN"}
         Me.Separator61 = New Elegant.Ui.Separator() With {.Name = "Separator61"}
-        Me.BTN_SCODES_GEN_AASHTO2010 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_AASHTO2010", .Text = "SCODES GEN AASHTO2010"}
+        Me.BTN_SCODES_GEN_AASHTO2010 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_AASHTO2010", .Text = "AASHTO 2010"}
         Me.Separator62 = New Elegant.Ui.Separator() With {.Name = "Separator62"}
-        Me.BTN_STRC_US_AASHTO = New Elegant.Ui.Button() With {.Name = "BTN_STRC_US_AASHTO", .Text = "STRC US AASHTO", .Tag = 4}
+        Me.BTN_STRC_US_AASHTO = New Elegant.Ui.Button() With {.Name = "BTN_STRC_US_AASHTO", .Text = "US AASHTO", .Tag = 4}
         Me.Separator_SlopeType = New Elegant.Ui.Separator() With {.Name = "Separator_SlopeType"}
         Me.TOG_SLOPE_CHAR_0 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_0", .Text = "General", .Tag = 0}
         Me.TOG_SLOPE_CHAR_1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_1", .Text = "Excavation", .Tag = 1}
@@ -679,8 +679,8 @@ Partial Class DeepMainElegant
         Me.TOG_SLOPE_CHAR_4 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_4", .Text = "Extreme Earthquake", .Tag = 4}
         Me.TOG_SLOPE_CHAR_5 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_5", .Text = "Extreme Water", .Tag = 5}
         Me.Panel6 = New System.Windows.Forms.Panel() With {.Name = "Panel6", .Location = New System.Drawing.Point(3, 81)}
-        Me.btnMoveUp = New Elegant.Ui.Button() With {.Name = "btnMoveUp", .Text = "MoveUp"}
-        Me.btnMoveDown = New Elegant.Ui.Button() With {.Name = "btnMoveDown", .Text = "MoveDown"}
+        Me.btnMoveUp = New Elegant.Ui.Button() With {.Name = "btnMoveUp", .Text = "Move Up"}
+        Me.btnMoveDown = New Elegant.Ui.Button() With {.Name = "btnMoveDown", .Text = "Move Down"}
         Me.buttonAddBlankDS = New Elegant.Ui.Button() With {.Name = "buttonAddBlankDS", .Text = "Add Blank Section"}
         Me.BTN_VisitPellavia = New Elegant.Ui.Button() With {.Name = "BTN_VisitPellavia", .Text = "VisitPellavia", .Visible = False}
         Me.ColumnHeader2 = New System.Windows.Forms.ColumnHeader() With {.Name = "ColumnHeader2"}
@@ -690,9 +690,9 @@ Partial Class DeepMainElegant
         Me.SPLT_Trench = New Elegant.Ui.SplitButton() With {.Name = "SPLT_Trench", .Text = "Trench"}
         Me.BTN_AnalyzeTrench = New Elegant.Ui.Button() With {.Name = "BTN_AnalyzeTrench", .Text = "AnalyzeTrench"}
         Me.PopupMenu45 = New Elegant.Ui.PopupMenu()
-        Me.BTN_TrenchResults = New Elegant.Ui.Button() With {.Name = "BTN_TrenchResults", .Text = "TrenchResults"}
-        Me.BTN_Trench_TableResults = New Elegant.Ui.Button() With {.Name = "BTN_Trench_TableResults", .Text = "Trench TableResults"}
-        Me.BTN_SaveAsVersion2011_1 = New Elegant.Ui.Button() With {.Name = "BTN_SaveAsVersion2011_1", .Text = "SaveAsVersion2011 1", .Tag = "11"}
+        Me.BTN_TrenchResults = New Elegant.Ui.Button() With {.Name = "BTN_TrenchResults", .Text = "Trench Results"}
+        Me.BTN_Trench_TableResults = New Elegant.Ui.Button() With {.Name = "BTN_Trench_TableResults", .Text = "Trench Table"}
+        Me.BTN_SaveAsVersion2011_1 = New Elegant.Ui.Button() With {.Name = "BTN_SaveAsVersion2011_1", .Text = "Save As Version 2011", .Tag = "11"}
         Me.RibbonTabPageMSE = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPageMSE", .Text = "MSE walls"}
         Me.RibbonGroup25 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup25", .Text = "Soil reinforcement"}
         Me.SplitButton1 = New Elegant.Ui.SplitButton() With {.Name = "SplitButton1", .Text = "Reinforcement Options"}
@@ -713,8 +713,8 @@ Partial Class DeepMainElegant
         Me.BTN_CompareBatchFiles = New Elegant.Ui.Button() With {.Name = "BTN_CompareBatchFiles", .Text = "CompareBatchFiles"}
         Me.Separator63 = New Elegant.Ui.Separator() With {.Name = "Separator63"}
         Me.Separator64 = New Elegant.Ui.Separator() With {.Name = "Separator64"}
-        Me.btnToolExcavate2 = New Elegant.Ui.ToggleButton() With {.Name = "btnToolExcavate2", .Text = "ToolExcavate2"}
-        Me.btnToolBackfill2 = New Elegant.Ui.ToggleButton() With {.Name = "btnToolBackfill2", .Text = "ToolBackfill2"}
+        Me.btnToolExcavate2 = New Elegant.Ui.ToggleButton() With {.Name = "btnToolExcavate2", .Text = "Excavate"}
+        Me.btnToolBackfill2 = New Elegant.Ui.ToggleButton() With {.Name = "btnToolBackfill2", .Text = "Backfill"}
         Me.Separator45 = New Elegant.Ui.Separator() With {.Name = "Separator45"}
         Me.DRP_ThrustMode = New Elegant.Ui.DropDown() With {.Name = "DRP_ThrustMode", .Text = "ThrustMode", .Visible = False}
         Me.PopupMenu49 = New Elegant.Ui.PopupMenu()
@@ -722,12 +722,12 @@ Partial Class DeepMainElegant
         Me.BTN_Thrust_Man0 = New Elegant.Ui.Button() With {.Name = "BTN_Thrust_Man0", .Text = "Thrust Man0"}
         Me.BTN_Thrust_Man1 = New Elegant.Ui.Button() With {.Name = "BTN_Thrust_Man1", .Text = "Thrust Man1"}
         Me.PopupMenu50 = New Elegant.Ui.PopupMenu()
-        Me.btnMaterialConcrete = New Elegant.Ui.Button() With {.Name = "btnMaterialConcrete", .Text = "MaterialConcrete"}
-        Me.btnReinforcementSteel = New Elegant.Ui.Button() With {.Name = "btnReinforcementSteel", .Text = "ReinforcementSteel"}
+        Me.btnMaterialConcrete = New Elegant.Ui.Button() With {.Name = "btnMaterialConcrete", .Text = "Concrete"}
+        Me.btnReinforcementSteel = New Elegant.Ui.Button() With {.Name = "btnReinforcementSteel", .Text = "Reinforcement Steel"}
         Me.btnSteel = New Elegant.Ui.Button() With {.Name = "btnSteel", .Text = "Steel"}
         Me.Separator65 = New Elegant.Ui.Separator() With {.Name = "Separator65"}
-        Me.btnMaterialUser = New Elegant.Ui.Button() With {.Name = "btnMaterialUser", .Text = "MaterialUser"}
-        Me.btnMaterialTimber = New Elegant.Ui.Button() With {.Name = "btnMaterialTimber", .Text = "MaterialTimber"}
+        Me.btnMaterialUser = New Elegant.Ui.Button() With {.Name = "btnMaterialUser", .Text = "User Material"}
+        Me.btnMaterialTimber = New Elegant.Ui.Button() With {.Name = "btnMaterialTimber", .Text = "Timber"}
         Me.DRP_ProblemType = New Elegant.Ui.DropDown() With {.Name = "DRP_ProblemType", .Text = "ProblemType"}
         Me.PopupMenu51 = New Elegant.Ui.PopupMenu()
         Me.TOG_ProblemType_Auto = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ProblemType_Auto", .Text = "Auto drive", .Tag = -1}
@@ -735,33 +735,33 @@ Partial Class DeepMainElegant
         Me.TOG_ProblemType_1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ProblemType_1", .Text = "Bin type walls", .Tag = 1}
         Me.TOG_ProblemType_3 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ProblemType_3", .Text = "Excavation right", .Tag = 3}
         Me.Separator66 = New Elegant.Ui.Separator() With {.Name = "Separator66"}
-        Me.BTN_LinkDS = New Elegant.Ui.Button() With {.Name = "BTN_LinkDS", .Text = "LinkDS"}
+        Me.BTN_LinkDS = New Elegant.Ui.Button() With {.Name = "BTN_LinkDS", .Text = "Link Sections"}
         Me.TOG_ProblemType_2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ProblemType_2", .Text = "Excavation left", .Tag = 2}
-        Me.BTN_STR_MatChange2 = New Elegant.Ui.SplitButton() With {.Name = "BTN_STR_MatChange2", .Text = "STR MatChange2"}
+        Me.BTN_STR_MatChange2 = New Elegant.Ui.SplitButton() With {.Name = "BTN_STR_MatChange2", .Text = "Material Changes"}
         Me.PopupMenu52 = New Elegant.Ui.PopupMenu()
-        Me.BTN_Edit_STRmatChanges = New Elegant.Ui.Button() With {.Name = "BTN_Edit_STRmatChanges", .Text = "Edit STRmatChanges"}
-        Me.BTN_STRmatChange_Erase = New Elegant.Ui.Button() With {.Name = "BTN_STRmatChange_Erase", .Text = "STRmatChange Erase"}
-        Me.BTN_STRmatChange_EraseAll = New Elegant.Ui.Button() With {.Name = "BTN_STRmatChange_EraseAll", .Text = "STRmatChange EraseAll"}
+        Me.BTN_Edit_STRmatChanges = New Elegant.Ui.Button() With {.Name = "BTN_Edit_STRmatChanges", .Text = "Edit Material Changes"}
+        Me.BTN_STRmatChange_Erase = New Elegant.Ui.Button() With {.Name = "BTN_STRmatChange_Erase", .Text = "Erase Stage Material Changes"}
+        Me.BTN_STRmatChange_EraseAll = New Elegant.Ui.Button() With {.Name = "BTN_STRmatChange_EraseAll", .Text = "Erase All Material Changes"}
         Me.SPLT_ToeFS = New Elegant.Ui.SplitButton() With {.Name = "SPLT_ToeFS", .Text = "ToeFS"}
         Me.PopupMenu53 = New Elegant.Ui.PopupMenu()
-        Me.TOG_ToeFS_passive = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ToeFS_passive", .Text = "ToeFS passive"}
-        Me.TOG_ToeFS_Rotation = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ToeFS_Rotation", .Text = "ToeFS Rotation"}
+        Me.TOG_ToeFS_passive = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ToeFS_passive", .Text = "Passive FS"}
+        Me.TOG_ToeFS_Rotation = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ToeFS_Rotation", .Text = "Rotation FS"}
     End Sub
 
     Private Sub InitializeComponentPart3()
-        Me.TOG_ToeFS_Length = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ToeFS_Length", .Text = "ToeFS Length"}
+        Me.TOG_ToeFS_Length = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ToeFS_Length", .Text = "Length FS"}
         Me.SPLT_Basal = New Elegant.Ui.SplitButton() With {.Name = "SPLT_Basal", .Text = "Basal"}
         Me.PopupMenu54 = New Elegant.Ui.PopupMenu()
-        Me.TOG_BasalFS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_BasalFS", .Text = "BasalFS"}
-        Me.btnAddWallSurcharge2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddWallSurcharge2", .Text = "AddWallSurcharge2"}
-        Me.btnAddWallLineLoad2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddWallLineLoad2", .Text = "AddWallLineLoad2"}
+        Me.TOG_BasalFS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_BasalFS", .Text = "Basal FS"}
+        Me.btnAddWallSurcharge2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddWallSurcharge2", .Text = "Add Wall Surcharge"}
+        Me.btnAddWallLineLoad2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddWallLineLoad2", .Text = "Add Wall Line Load"}
         Me.Separator75 = New Elegant.Ui.Separator() With {.Name = "Separator75"}
-        Me.btnDrawMoment2 = New Elegant.Ui.ToggleButton() With {.Name = "btnDrawMoment2", .Text = "DrawMoment2"}
-        Me.btnAddPrescribed2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddPrescribed2", .Text = "AddPrescribed2"}
+        Me.btnDrawMoment2 = New Elegant.Ui.ToggleButton() With {.Name = "btnDrawMoment2", .Text = "Add Moment"}
+        Me.btnAddPrescribed2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddPrescribed2", .Text = "Add Prescribed"}
         Me.Separator77 = New Elegant.Ui.Separator() With {.Name = "Separator77"}
-        Me.btnAddBuilding2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddBuilding2", .Text = "AddBuilding2"}
-        Me.btnDrawFooting2 = New Elegant.Ui.ToggleButton() With {.Name = "btnDrawFooting2", .Text = "DrawFooting2"}
-        Me.btnAdd3Dsurcharge = New Elegant.Ui.ToggleButton() With {.Name = "btnAdd3Dsurcharge", .Text = "Add3Dsurcharge"}
+        Me.btnAddBuilding2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddBuilding2", .Text = "Add Building"}
+        Me.btnDrawFooting2 = New Elegant.Ui.ToggleButton() With {.Name = "btnDrawFooting2", .Text = "Add Footing"}
+        Me.btnAdd3Dsurcharge = New Elegant.Ui.ToggleButton() With {.Name = "btnAdd3Dsurcharge", .Text = "Add 3D Surcharge"}
         Me.Panel2 = New Elegant.Ui.Panel() With {.Name = "Panel2"}
         Me.Panel1 = New Elegant.Ui.Panel() With {.Name = "Panel1"}
         Me.TabGeneral = New System.Windows.Forms.TabControl() With {.Name = "TabGeneral", .Dock = System.Windows.Forms.DockStyle.Fill}
@@ -779,62 +779,62 @@ Partial Class DeepMainElegant
         Me.btn_Draw_Wall_Element_Left = New Elegant.Ui.Button() With {.Name = "btn_Draw_Wall_Element_Left", .Text = "Draw Wall Element Left"}
         Me.btn_Draw_Wall_Element_Right = New Elegant.Ui.Button() With {.Name = "btn_Draw_Wall_Element_Right", .Text = "Draw Wall Element Right"}
         Me.GRB_Locale = New System.Windows.Forms.GroupBox() With {.Name = "GRB_Locale", .Text = "Locale", .Location = New System.Drawing.Point(3, 3)}
-        Me.BTN_EstimateCost = New Elegant.Ui.Button() With {.Name = "BTN_EstimateCost", .Text = "EstimateCost"}
-        Me.RBTN_EditBoring2 = New Elegant.Ui.SplitButton() With {.Name = "RBTN_EditBoring2", .Text = "EditBoring2"}
+        Me.BTN_EstimateCost = New Elegant.Ui.Button() With {.Name = "BTN_EstimateCost", .Text = "Estimate Cost"}
+        Me.RBTN_EditBoring2 = New Elegant.Ui.SplitButton() With {.Name = "RBTN_EditBoring2", .Text = "Edit Boring"}
         Me.SeparatorCPT = New Elegant.Ui.Separator() With {.Name = "SeparatorCPT"}
         Me.SeparatorLoadAdvanced = New Elegant.Ui.Separator() With {.Name = "SeparatorLoadAdvanced"}
-        Me.RBTN_ElasticLoadOoptions2 = New Elegant.Ui.Button() With {.Name = "RBTN_ElasticLoadOoptions2", .Text = "ElasticLoadOoptions2"}
+        Me.RBTN_ElasticLoadOoptions2 = New Elegant.Ui.Button() With {.Name = "RBTN_ElasticLoadOoptions2", .Text = "Elastic Load Options"}
         Me.editEditWall1 = New Elegant.Ui.SplitButton() With {.Name = "editEditWall1", .Text = "Edit Wall"}
         Me.PopupMenu58 = New Elegant.Ui.PopupMenu()
-        Me.TOG_AddLeftWallBeam = New Elegant.Ui.ToggleButton() With {.Name = "TOG_AddLeftWallBeam", .Text = "AddLeftWallBeam"}
+        Me.TOG_AddLeftWallBeam = New Elegant.Ui.ToggleButton() With {.Name = "TOG_AddLeftWallBeam", .Text = "Add Left Wall Beam"}
         Me.btnEditWall2B = New Elegant.Ui.SplitButton() With {.Name = "btnEditWall2B", .Text = "EditWall2B"}
         Me.PopupMenu59 = New Elegant.Ui.PopupMenu()
         Me.TOG_AddRightWallbeam = New Elegant.Ui.ToggleButton() With {.Name = "TOG_AddRightWallbeam", .Text = "AddRightWallbeam"}
         Me.Separator1 = New Elegant.Ui.Separator() With {.Name = "Separator1"}
-        Me.BTN_EditLoadCombs = New Elegant.Ui.Button() With {.Name = "BTN_EditLoadCombs", .Text = "EditLoadCombs"}
-        Me.BTN_LoadCombAssign = New Elegant.Ui.Button() With {.Name = "BTN_LoadCombAssign", .Text = "LoadCombAssign"}
-        Me.RibbonDrop_WaterMode = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_WaterMode", .Text = "WaterMode", .Tag = "WaterMode: "}
+        Me.BTN_EditLoadCombs = New Elegant.Ui.Button() With {.Name = "BTN_EditLoadCombs", .Text = "Edit Load Combinations"}
+        Me.BTN_LoadCombAssign = New Elegant.Ui.Button() With {.Name = "BTN_LoadCombAssign", .Text = "Assign Load Combinations"}
+        Me.RibbonDrop_WaterMode = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_WaterMode", .Text = "Water", .Tag = "Water: "}
         Me.Separator76 = New Elegant.Ui.Separator() With {.Name = "Separator76"}
         Me.Separator78 = New Elegant.Ui.Separator() With {.Name = "Separator78"}
-        Me.RDROP_AutoTB = New Elegant.Ui.DropDown() With {.Name = "RDROP_AutoTB", .Text = "RDROP AutoTB", .Tag = "RDROP AutoTB: "}
-        Me.RibbonDrop_SCODE = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_SCODE", .Text = "SCODE"}
+        Me.RDROP_AutoTB = New Elegant.Ui.DropDown() With {.Name = "RDROP_AutoTB", .Text = "Tieback Auto Design", .Tag = "Tieback Auto Design: "}
+        Me.RibbonDrop_SCODE = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_SCODE", .Text = "Soil Code"}
         Me.PopupMenu5 = New Elegant.Ui.PopupMenu()
-        Me.RBTM_SCODE_None = New Elegant.Ui.Button() With {.Name = "RBTM_SCODE_None", .Text = "SCODE None"}
+        Me.RBTM_SCODE_None = New Elegant.Ui.Button() With {.Name = "RBTM_SCODE_None", .Text = "None"}
         Me.Separator9 = New Elegant.Ui.Separator() With {.Name = "Separator9"}
-        Me.BTN_SelectSoilCode = New Elegant.Ui.Button() With {.Name = "BTN_SelectSoilCode", .Text = "SelectSoilCode"}
+        Me.BTN_SelectSoilCode = New Elegant.Ui.Button() With {.Name = "BTN_SelectSoilCode", .Text = "Select Soil Code"}
         Me.Separator20 = New Elegant.Ui.Separator() With {.Name = "Separator20"}
-        Me.RBTM_SCODE_EUR1 = New Elegant.Ui.Button() With {.Name = "RBTM_SCODE_EUR1", .Text = "SCODE EUR1"}
-        Me.RBTM_SCODE_EUR2 = New Elegant.Ui.Button() With {.Name = "RBTM_SCODE_EUR2", .Text = "SCODE EUR2"}
+        Me.RBTM_SCODE_EUR1 = New Elegant.Ui.Button() With {.Name = "RBTM_SCODE_EUR1", .Text = "EC7-07 DA-1/1"}
+        Me.RBTM_SCODE_EUR2 = New Elegant.Ui.Button() With {.Name = "RBTM_SCODE_EUR2", .Text = "EC7-07 DA-1/2"}
         Me.Separator10 = New Elegant.Ui.Separator() With {.Name = "Separator10"}
-        Me.RBTM_SCODE_ITA1 = New Elegant.Ui.Button() With {.Name = "RBTM_SCODE_ITA1", .Text = "SCODE ITA1"}
-        Me.RBTM_SCODE_ITA2 = New Elegant.Ui.Button() With {.Name = "RBTM_SCODE_ITA2", .Text = "SCODE ITA2"}
-        Me.RBTM_SCODE_ITA3 = New Elegant.Ui.Button() With {.Name = "RBTM_SCODE_ITA3", .Text = "SCODE ITA3"}
-        Me.RBTM_SCODE_ITA5 = New Elegant.Ui.Button() With {.Name = "RBTM_SCODE_ITA5", .Text = "SCODE ITA5"}
+        Me.RBTM_SCODE_ITA1 = New Elegant.Ui.Button() With {.Name = "RBTM_SCODE_ITA1", .Text = "DM08 APP1-A"}
+        Me.RBTM_SCODE_ITA2 = New Elegant.Ui.Button() With {.Name = "RBTM_SCODE_ITA2", .Text = "DM08 APP1-B"}
+        Me.RBTM_SCODE_ITA3 = New Elegant.Ui.Button() With {.Name = "RBTM_SCODE_ITA3", .Text = "DM08 EQK"}
+        Me.RBTM_SCODE_ITA5 = New Elegant.Ui.Button() With {.Name = "RBTM_SCODE_ITA5", .Text = "DM08 EQK-STR"}
         Me.Separator11 = New Elegant.Ui.Separator() With {.Name = "Separator11"}
-        Me.RBTM_SCODE_UseMulti = New Elegant.Ui.Button() With {.Name = "RBTM_SCODE_UseMulti", .Text = "SCODE UseMulti"}
+        Me.RBTM_SCODE_UseMulti = New Elegant.Ui.Button() With {.Name = "RBTM_SCODE_UseMulti", .Text = "Use Multiple Codes"}
         Me.Separator21 = New Elegant.Ui.Separator() With {.Name = "Separator21"}
-        Me.BTN_CurrentSoilCodeSettings = New Elegant.Ui.Button() With {.Name = "BTN_CurrentSoilCodeSettings", .Text = "CurrentSoilCodeSettings"}
-        Me.BTN_SCODES_GEN_PEN_DOT = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_PEN_DOT", .Text = "SCODES GEN PEN DOT"}
+        Me.BTN_CurrentSoilCodeSettings = New Elegant.Ui.Button() With {.Name = "BTN_CurrentSoilCodeSettings", .Text = "Current Code Settings"}
+        Me.BTN_SCODES_GEN_PEN_DOT = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_PEN_DOT", .Text = "PennDOT"}
         Me.Separator79 = New Elegant.Ui.Separator() With {.Name = "Separator79"}
         Me.BTN_OptimizeAll = New Elegant.Ui.Button() With {.Name = "BTN_OptimizeAll", .Text = "OptimizeAll"}
-        Me.BTN_ImportABIM = New Elegant.Ui.Button() With {.Name = "BTN_ImportABIM", .Text = "ImportABIM"}
+        Me.BTN_ImportABIM = New Elegant.Ui.Button() With {.Name = "BTN_ImportABIM", .Text = "Import ABIM"}
         Me.RBTN_Hoop_Force = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Hoop_Force", .Text = "Hoop Force"}
         Me.RBTM_STR_Standard_4 = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_4", .Text = "South Korean"}
-        Me.BTN_SaveAsVersion2012 = New Elegant.Ui.Button() With {.Name = "BTN_SaveAsVersion2012", .Text = "SaveAsVersion2012", .Tag = "12"}
-        Me.BTN_StageCalculations = New Elegant.Ui.Button() With {.Name = "BTN_StageCalculations", .Text = "StageCalculations"}
-        Me.DRP_STAGES_DEL = New Elegant.Ui.DropDown() With {.Name = "DRP_STAGES_DEL", .Text = "STAGES DEL"}
+        Me.BTN_SaveAsVersion2012 = New Elegant.Ui.Button() With {.Name = "BTN_SaveAsVersion2012", .Text = "Save As Version 2012", .Tag = "12"}
+        Me.BTN_StageCalculations = New Elegant.Ui.Button() With {.Name = "BTN_StageCalculations", .Text = "Stage Calculations"}
+        Me.DRP_STAGES_DEL = New Elegant.Ui.DropDown() With {.Name = "DRP_STAGES_DEL", .Text = "Stages"}
         Me.PopupMenu60 = New Elegant.Ui.PopupMenu()
-        Me.BTN_Stage_Delete = New Elegant.Ui.Button() With {.Name = "BTN_Stage_Delete", .Text = "Stage Delete"}
-        Me.BTN_Stage_Insert = New Elegant.Ui.Button() With {.Name = "BTN_Stage_Insert", .Text = "Stage Insert"}
-        Me.BTN_Stage_Copy = New Elegant.Ui.Button() With {.Name = "BTN_Stage_Copy", .Text = "Stage Copy"}
-        Me.BTN_Stage_Paste = New Elegant.Ui.Button() With {.Name = "BTN_Stage_Paste", .Text = "Stage Paste"}
-        Me.btnSoilTypes2 = New Elegant.Ui.SplitButton() With {.Name = "btnSoilTypes2", .Text = "SoilTypes2"}
-        Me.BTN_SoilChangeCommands = New Elegant.Ui.Button() With {.Name = "BTN_SoilChangeCommands", .Text = "SoilChangeCommands"}
+        Me.BTN_Stage_Delete = New Elegant.Ui.Button() With {.Name = "BTN_Stage_Delete", .Text = "Delete Stage"}
+        Me.BTN_Stage_Insert = New Elegant.Ui.Button() With {.Name = "BTN_Stage_Insert", .Text = "Insert Stage"}
+        Me.BTN_Stage_Copy = New Elegant.Ui.Button() With {.Name = "BTN_Stage_Copy", .Text = "Copy Stage"}
+        Me.BTN_Stage_Paste = New Elegant.Ui.Button() With {.Name = "BTN_Stage_Paste", .Text = "Paste Stage"}
+        Me.btnSoilTypes2 = New Elegant.Ui.SplitButton() With {.Name = "btnSoilTypes2", .Text = "Soil Types"}
+        Me.BTN_SoilChangeCommands = New Elegant.Ui.Button() With {.Name = "BTN_SoilChangeCommands", .Text = "Soil Changes"}
         Me.Separator80 = New Elegant.Ui.Separator() With {.Name = "Separator80"}
         Me.DropDown2 = New Elegant.Ui.DropDown() With {.Name = "DropDown2", .Text = "Edit"}
         Me.PopupMenu61 = New Elegant.Ui.PopupMenu()
         Me.Separator83 = New Elegant.Ui.Separator() With {.Name = "Separator83"}
-        Me.BTN_EditWall2 = New Elegant.Ui.Button() With {.Name = "BTN_EditWall2", .Text = "EditWall2"}
+        Me.BTN_EditWall2 = New Elegant.Ui.Button() With {.Name = "BTN_EditWall2", .Text = "Edit Wall"}
         Me.Separator82 = New Elegant.Ui.Separator() With {.Name = "Separator82"}
         Me.BTN_EditTiebacks2 = New Elegant.Ui.Button() With {.Name = "BTN_EditTiebacks2", .Text = "EditTiebacks2"}
         Me.BTN_EditStruts2 = New Elegant.Ui.Button() With {.Name = "BTN_EditStruts2", .Text = "EditStruts2"}
@@ -842,9 +842,9 @@ Partial Class DeepMainElegant
         Me.BTN_EditHelical2 = New Elegant.Ui.Button() With {.Name = "BTN_EditHelical2", .Text = "EditHelical2"}
         Me.BTN_EditWales2 = New Elegant.Ui.Button() With {.Name = "BTN_EditWales2", .Text = "EditWales2"}
         Me.Separator81 = New Elegant.Ui.Separator() With {.Name = "Separator81"}
-        Me.BTN_EditMaterials2 = New Elegant.Ui.Button() With {.Name = "BTN_EditMaterials2", .Text = "EditMaterials2"}
+        Me.BTN_EditMaterials2 = New Elegant.Ui.Button() With {.Name = "BTN_EditMaterials2", .Text = "Edit Materials"}
         Me.Separator2 = New Elegant.Ui.Separator() With {.Name = "Separator2"}
-        Me.BTN_SLP_SUR_AUTO = New Elegant.Ui.Button() With {.Name = "BTN_SLP_SUR_AUTO", .Text = "SLP SUR AUTO"}
+        Me.BTN_SLP_SUR_AUTO = New Elegant.Ui.Button() With {.Name = "BTN_SLP_SUR_AUTO", .Text = "Auto Surface"}
         Me.Tab3D = New System.Windows.Forms.TabPage() With {.Name = "Tab3D", .Text = "Tab3D"}
         Me.TREE_3D = New System.Windows.Forms.TreeView() With {.Name = "TREE_3D", .Dock = System.Windows.Forms.DockStyle.Fill}
         Me.GRB_3DWiz = New System.Windows.Forms.GroupBox() With {.Name = "GRB_3DWiz", .Text = "3DWiz", .Location = New System.Drawing.Point(3, 3)}
@@ -854,11 +854,11 @@ Partial Class DeepMainElegant
         Me.BTN_Calculate3D_Frames = New Elegant.Ui.Button() With {.Name = "BTN_Calculate3D_Frames", .Text = "Calculate3D Frames"}
         Me.BTN_Refresh3Dsupports = New Elegant.Ui.Button() With {.Name = "BTN_Refresh3Dsupports", .Text = "Refresh3Dsupports"}
         Me.TOG_ADD_3DANCHOR = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ADD_3DANCHOR", .Text = "ADD 3DANCHOR"}
-        Me.SPL_CodeOptions = New Elegant.Ui.SplitButton() With {.Name = "SPL_CodeOptions", .Text = "SPL CodeOptions"}
+        Me.SPL_CodeOptions = New Elegant.Ui.SplitButton() With {.Name = "SPL_CodeOptions", .Text = "Steel Code"}
         Me.PopupMenu62 = New Elegant.Ui.PopupMenu()
         Me.TOG_BlackWhite3D = New Elegant.Ui.ToggleButton() With {.Name = "TOG_BlackWhite3D", .Text = "BlackWhite3D"}
         Me.BTN_3DExplode = New Elegant.Ui.Button() With {.Name = "BTN_3DExplode", .Text = "3DExplode"}
-        Me.BTN_StartSettings = New Elegant.Ui.Button() With {.Name = "BTN_StartSettings", .Text = "StartSettings"}
+        Me.BTN_StartSettings = New Elegant.Ui.Button() With {.Name = "BTN_StartSettings", .Text = "Start Settings"}
         Me.BTN_SCODES_GEN_CALTRANS_12 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_CALTRANS_12", .Text = "SCODES GEN CALTRANS 12", .Visible = False}
         Me.Button5 = New Elegant.Ui.Button() With {.Name = "Button5", .Text = "Button5"}
         Me.Separator8 = New Elegant.Ui.Separator() With {.Name = "Separator8"}
@@ -866,7 +866,7 @@ Partial Class DeepMainElegant
         Me.Separator50 = New Elegant.Ui.Separator() With {.Name = "Separator50"}
         Me.Separator84 = New Elegant.Ui.Separator() With {.Name = "Separator84"}
         Me.Separator38 = New Elegant.Ui.Separator() With {.Name = "Separator38"}
-        Me.RibbonDrop_DR_BelowSub = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_DR_BelowSub", .Text = "DR BelowSub", .Tag = "DR BelowSub: "}
+        Me.RibbonDrop_DR_BelowSub = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_DR_BelowSub", .Text = "Below Subgrade", .Tag = "Below Subgrade: "}
         Me.DRP_BEAM_LEM = New Elegant.Ui.DropDown() With {.Name = "DRP_BEAM_LEM", .Text = "BEAM LEM"}
         Me.PopupMenu63 = New Elegant.Ui.PopupMenu()
         Me.Separator85 = New Elegant.Ui.Separator() With {.Name = "Separator85"}
@@ -874,44 +874,44 @@ Partial Class DeepMainElegant
         Me.BTN_LEM_FHWA = New Elegant.Ui.Button() With {.Name = "BTN_LEM_FHWA", .Text = "LEM FHWA", .Tag = CInt(BEAM_ANALYSIS_TYPE.BEAM_ON_ELASTIC_SP_fhwa)}
         Me.BTN_LEM_SIMPLE_SPAN_NEG = New Elegant.Ui.Button() With {.Name = "BTN_LEM_SIMPLE_SPAN_NEG", .Text = "LEM SIMPLE SPAN NEG", .Tag = CInt(BEAM_ANALYSIS_TYPE.SIMPLE_SPAN_NEG)}
         Me.BTN_WALL_NEG_MOMENT = New Elegant.Ui.Button() With {.Name = "BTN_WALL_NEG_MOMENT", .Text = "WALL NEG MOMENT"}
-        Me.RBTM_Drive_AdaptiveApparent = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_AdaptiveApparent", .Text = "Drive AdaptiveApparent"}
+        Me.RBTM_Drive_AdaptiveApparent = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_AdaptiveApparent", .Text = "Adaptive Apparent"}
         Me.RibbonGroup26 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup26", .Text = "Copy to folder"}
         Me.Separator86 = New Elegant.Ui.Separator() With {.Name = "Separator86"}
         Me.Separator87 = New Elegant.Ui.Separator() With {.Name = "Separator87"}
-        Me.BTN_IgnorePassiveOverDepth = New Elegant.Ui.Button() With {.Name = "BTN_IgnorePassiveOverDepth", .Text = "IgnorePassiveOverDepth"}
-        Me.RBTN_Kp_USER = New Elegant.Ui.Button() With {.Name = "RBTN_Kp_USER", .Text = "Kp USER"}
-        Me.BTN_Resist_PassiveSlope = New Elegant.Ui.Button() With {.Name = "BTN_Resist_PassiveSlope", .Text = "Resist PassiveSlope"}
+        Me.BTN_IgnorePassiveOverDepth = New Elegant.Ui.Button() With {.Name = "BTN_IgnorePassiveOverDepth", .Text = "Ignore Passive over Depth"}
+        Me.RBTN_Kp_USER = New Elegant.Ui.Button() With {.Name = "RBTN_Kp_USER", .Text = "User Kp"}
+        Me.BTN_Resist_PassiveSlope = New Elegant.Ui.Button() With {.Name = "BTN_Resist_PassiveSlope", .Text = "Passive Slope"}
         Me.Separator89 = New Elegant.Ui.Separator() With {.Name = "Separator89"}
         Me.Separator88 = New Elegant.Ui.Separator() With {.Name = "Separator88"}
         Me.TOG_3D_SPLIT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_3D_SPLIT", .Text = "3D SPLIT"}
         Me.BTN_3D_Refresh = New Elegant.Ui.Button() With {.Name = "BTN_3D_Refresh", .Text = "3D Refresh"}
-        Me.TOG_HideWallElementResults = New Elegant.Ui.ToggleButton() With {.Name = "TOG_HideWallElementResults", .Text = "HideWallElementResults"}
-        Me.TOG_ShowTiebackDims = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ShowTiebackDims", .Text = "ShowTiebackDims"}
-        Me.TOG_ShearStrength = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ShearStrength", .Text = "ShearStrength"}
+        Me.TOG_HideWallElementResults = New Elegant.Ui.ToggleButton() With {.Name = "TOG_HideWallElementResults", .Text = "Hide Wall Element Results"}
+        Me.TOG_ShowTiebackDims = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ShowTiebackDims", .Text = "Show Tieback Dimensions"}
+        Me.TOG_ShearStrength = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ShearStrength", .Text = "Shear Strength"}
         Me.Separator91 = New Elegant.Ui.Separator() With {.Name = "Separator91"}
         Me.Separator90 = New Elegant.Ui.Separator() With {.Name = "Separator90"}
         Me.BTN_LEM_CT_SHORING_MANUAL = New Elegant.Ui.Button() With {.Name = "BTN_LEM_CT_SHORING_MANUAL", .Text = "LEM CT SHORING MANUAL", .Tag = CInt(BEAM_ANALYSIS_TYPE.CONT_SPAN_NEG)}
-        Me.RBTM_DR_Below_UserSlopes = New Elegant.Ui.Button() With {.Name = "RBTM_DR_Below_UserSlopes", .Text = "DR Below UserSlopes"}
+        Me.RBTM_DR_Below_UserSlopes = New Elegant.Ui.Button() With {.Name = "RBTM_DR_Below_UserSlopes", .Text = "User Slopes"}
         Me.Separator92 = New Elegant.Ui.Separator() With {.Name = "Separator92"}
-        Me.BTN_DR_UserPressureBelowGrade_Edit = New Elegant.Ui.Button() With {.Name = "BTN_DR_UserPressureBelowGrade_Edit", .Text = "DR UserPressureBelowGrade Edit"}
+        Me.BTN_DR_UserPressureBelowGrade_Edit = New Elegant.Ui.Button() With {.Name = "BTN_DR_UserPressureBelowGrade_Edit", .Text = "User Pressure Below Grade"}
         Me.Separator93 = New Elegant.Ui.Separator() With {.Name = "Separator93"}
         Me.Separator94 = New Elegant.Ui.Separator() With {.Name = "Separator94"}
-        Me.BTN_CALTRANS_SETTINGS = New Elegant.Ui.Button() With {.Name = "BTN_CALTRANS_SETTINGS", .Text = "CALTRANS SETTINGS"}
-        Me.SPLT_TEST_ActiveWedges = New Elegant.Ui.SplitButton() With {.Name = "SPLT_TEST_ActiveWedges", .Text = "TEST ActiveWedges"}
+        Me.BTN_CALTRANS_SETTINGS = New Elegant.Ui.Button() With {.Name = "BTN_CALTRANS_SETTINGS", .Text = "CALTRANS Settings"}
+        Me.SPLT_TEST_ActiveWedges = New Elegant.Ui.SplitButton() With {.Name = "SPLT_TEST_ActiveWedges", .Text = "Active Wedges"}
         Me.PopupMenu64 = New Elegant.Ui.PopupMenu()
-        Me.BTN_ActiveSearch2 = New Elegant.Ui.Button() With {.Name = "BTN_ActiveSearch2", .Text = "ActiveSearch2"}
-        Me.BTN_Test_AutoSearchPressures = New Elegant.Ui.Button() With {.Name = "BTN_Test_AutoSearchPressures", .Text = "Test AutoSearchPressures"}
-        Me.BTN_AutoThrustOptions = New Elegant.Ui.Button() With {.Name = "BTN_AutoThrustOptions", .Text = "AutoThrustOptions"}
-        Me.BTN_PassiveSearch2 = New Elegant.Ui.Button() With {.Name = "BTN_PassiveSearch2", .Text = "PassiveSearch2"}
+        Me.BTN_ActiveSearch2 = New Elegant.Ui.Button() With {.Name = "BTN_ActiveSearch2", .Text = "Active Search"}
+        Me.BTN_Test_AutoSearchPressures = New Elegant.Ui.Button() With {.Name = "BTN_Test_AutoSearchPressures", .Text = "Auto Search Pressures"}
+        Me.BTN_AutoThrustOptions = New Elegant.Ui.Button() With {.Name = "BTN_AutoThrustOptions", .Text = "Auto Thrust Options"}
+        Me.BTN_PassiveSearch2 = New Elegant.Ui.Button() With {.Name = "BTN_PassiveSearch2", .Text = "Passive Search"}
         Me.Separator71 = New Elegant.Ui.Separator() With {.Name = "Separator71"}
         Me.TOG_Show_Ka_Kp_Searches = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Show_Ka_Kp_Searches", .Text = "Show Ka Kp Searches"}
         Me.MNU_AddNewLinkedSectionToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "MNU_AddNewLinkedSectionToolStripMenuItem", .Text = "AddNewLinkedSection"}
         Me.BTN_DXF = New Elegant.Ui.Button() With {.Name = "BTN_DXF", .Text = "DXF"}
-        Me.DRP_EQ_Mode_TwoWalls = New Elegant.Ui.DropDown() With {.Name = "DRP_EQ_Mode_TwoWalls", .Text = "EQ Mode TwoWalls", .Tag = "EQ Mode TwoWalls: "}
+        Me.DRP_EQ_Mode_TwoWalls = New Elegant.Ui.DropDown() With {.Name = "DRP_EQ_Mode_TwoWalls", .Text = "Two Walls", .Tag = "Two Walls: "}
         Me.PopupMenu65 = New Elegant.Ui.PopupMenu()
-        Me.TOG_EQ_2_AUTO = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EQ_2_AUTO", .Text = "EQ 2 AUTO"}
-        Me.TOG_EQ_2_LEFT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EQ_2_LEFT", .Text = "EQ 2 LEFT"}
-        Me.TOG_EQ_2RIGHT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EQ_2RIGHT", .Text = "EQ 2RIGHT"}
+        Me.TOG_EQ_2_AUTO = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EQ_2_AUTO", .Text = "Auto"}
+        Me.TOG_EQ_2_LEFT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EQ_2_LEFT", .Text = "Left"}
+        Me.TOG_EQ_2RIGHT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EQ_2RIGHT", .Text = "Right"}
         Me.SPLT_NL_Arching = New Elegant.Ui.SplitButton() With {.Name = "SPLT_NL_Arching", .Text = "NL Arching"}
         Me.PopupMenu66 = New Elegant.Ui.PopupMenu()
         Me.TOG_NL_ARCH_YES = New Elegant.Ui.ToggleButton() With {.Name = "TOG_NL_ARCH_YES", .Text = "NL ARCH YES"}
@@ -924,74 +924,74 @@ Partial Class DeepMainElegant
         Me.RTXT_Wall1_Ddrive = New Elegant.Ui.TextBox() With {.Name = "RTXT_Wall1_Ddrive"}
         Me.PAN_WALL_DELTA_DRIVE2 = New Elegant.Ui.Panel() With {.Name = "PAN_WALL_DELTA_DRIVE2"}
         Me.RTXT_Wall2_Drive = New Elegant.Ui.TextBox() With {.Name = "RTXT_Wall2_Drive"}
-        Me.LAB_WALL1_DELTA = New Elegant.Ui.Label() With {.Name = "LAB_WALL1_DELTA", .Text = "WALL1 DELTA"}
-        Me.LAB_WALL2_DELTA = New Elegant.Ui.Label() With {.Name = "LAB_WALL2_DELTA", .Text = "WALL2 DELTA"}
+        Me.LAB_WALL1_DELTA = New Elegant.Ui.Label() With {.Name = "LAB_WALL1_DELTA", .Text = "Wall 1 δ"}
+        Me.LAB_WALL2_DELTA = New Elegant.Ui.Label() With {.Name = "LAB_WALL2_DELTA", .Text = "Wall 2 δ"}
         Me.Separator97 = New Elegant.Ui.Separator() With {.Name = "Separator97"}
-        Me.TOG_UseRowesMethod = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UseRowesMethod", .Text = "UseRowesMethod"}
-        Me.SPLT_THRUST = New Elegant.Ui.SplitButton() With {.Name = "SPLT_THRUST", .Text = "THRUST"}
+        Me.TOG_UseRowesMethod = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UseRowesMethod", .Text = "Rowe's Method"}
+        Me.SPLT_THRUST = New Elegant.Ui.SplitButton() With {.Name = "SPLT_THRUST", .Text = "Thrust"}
         Me.PopupMenu67 = New Elegant.Ui.PopupMenu()
-        Me.TOG_THRUST_AUTO = New Elegant.Ui.ToggleButton() With {.Name = "TOG_THRUST_AUTO", .Text = "THRUST AUTO"}
-        Me.TOG_THRUST_MANUAL = New Elegant.Ui.ToggleButton() With {.Name = "TOG_THRUST_MANUAL", .Text = "THRUST MANUAL"}
-        Me.TOG_THRUST_USER = New Elegant.Ui.ToggleButton() With {.Name = "TOG_THRUST_USER", .Text = "THRUST USER"}
+        Me.TOG_THRUST_AUTO = New Elegant.Ui.ToggleButton() With {.Name = "TOG_THRUST_AUTO", .Text = "Auto Thrust"}
+        Me.TOG_THRUST_MANUAL = New Elegant.Ui.ToggleButton() With {.Name = "TOG_THRUST_MANUAL", .Text = "Manual Thrust"}
+        Me.TOG_THRUST_USER = New Elegant.Ui.ToggleButton() With {.Name = "TOG_THRUST_USER", .Text = "User Thrust"}
         Me.RBTM_STR_Standard_5 = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_5", .Text = "China"}
         Me.BTN_DXF2 = New Elegant.Ui.Button() With {.Name = "BTN_DXF2", .Text = "DXF2"}
-        Me.BTN_TEST_ACTIVE_CUSTOM = New Elegant.Ui.Button() With {.Name = "BTN_TEST_ACTIVE_CUSTOM", .Text = "TEST ACTIVE CUSTOM"}
+        Me.BTN_TEST_ACTIVE_CUSTOM = New Elegant.Ui.Button() With {.Name = "BTN_TEST_ACTIVE_CUSTOM", .Text = "Custom Active Test"}
         Me.Separator98 = New Elegant.Ui.Separator() With {.Name = "Separator98"}
-        Me.BTN_SheetPileCorrosion = New Elegant.Ui.Button() With {.Name = "BTN_SheetPileCorrosion", .Text = "SheetPileCorrosion"}
-        Me.TOG_SLOPE_AUTO_SETLEFT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_AUTO_SETLEFT", .Text = "SLOPE AUTO SETLEFT"}
-        Me.TOG_SLOPE_AUTO_SETRIGHT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_AUTO_SETRIGHT", .Text = "SLOPE AUTO SETRIGHT"}
+        Me.BTN_SheetPileCorrosion = New Elegant.Ui.Button() With {.Name = "BTN_SheetPileCorrosion", .Text = "Sheet Pile Corrosion"}
+        Me.TOG_SLOPE_AUTO_SETLEFT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_AUTO_SETLEFT", .Text = "Auto Left"}
+        Me.TOG_SLOPE_AUTO_SETRIGHT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_AUTO_SETRIGHT", .Text = "Auto Right"}
         Me.BTN_HydStruts = New Elegant.Ui.Button() With {.Name = "BTN_HydStruts", .Text = "HydStruts"}
-        Me.BTN_Drive_KaKo = New Elegant.Ui.Button() With {.Name = "BTN_Drive_KaKo", .Text = "Drive KaKo"}
-        Me.RBTM_Water_Balance = New Elegant.Ui.Button() With {.Name = "RBTM_Water_Balance", .Text = "Water Balance"}
-        Me.BTN_CODEMODE_ASD1989 = New Elegant.Ui.Button() With {.Name = "BTN_CODEMODE_ASD1989", .Text = "CODEMODE ASD1989", .Tag = 1}
-        Me.BTN_TEST_PASSIVE_CUSTOM = New Elegant.Ui.Button() With {.Name = "BTN_TEST_PASSIVE_CUSTOM", .Text = "TEST PASSIVE CUSTOM"}
-        Me.RBTN_Results_SHapparent = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_SHapparent", .Text = "SHapparent"}
+        Me.BTN_Drive_KaKo = New Elegant.Ui.Button() With {.Name = "BTN_Drive_KaKo", .Text = "Ka and Ko"}
+        Me.RBTM_Water_Balance = New Elegant.Ui.Button() With {.Name = "RBTM_Water_Balance", .Text = "Balanced"}
+        Me.BTN_CODEMODE_ASD1989 = New Elegant.Ui.Button() With {.Name = "BTN_CODEMODE_ASD1989", .Text = "ASD 1989", .Tag = 1}
+        Me.BTN_TEST_PASSIVE_CUSTOM = New Elegant.Ui.Button() With {.Name = "BTN_TEST_PASSIVE_CUSTOM", .Text = "Custom Passive Test"}
+        Me.RBTN_Results_SHapparent = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_SHapparent", .Text = "Apparent Pressures"}
         Me.Separator99 = New Elegant.Ui.Separator() With {.Name = "Separator99"}
-        Me.TOG_Drive_Use3D = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Drive_Use3D", .Text = "Drive Use3D"}
-        Me.BTN_3D_PressureSearchOptions = New Elegant.Ui.Button() With {.Name = "BTN_3D_PressureSearchOptions", .Text = "3D PressureSearchOptions"}
+        Me.TOG_Drive_Use3D = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Drive_Use3D", .Text = "3D Driving Wedges"}
+        Me.BTN_3D_PressureSearchOptions = New Elegant.Ui.Button() With {.Name = "BTN_3D_PressureSearchOptions", .Text = "3D Pressure Search Options"}
         Me.Separator100 = New Elegant.Ui.Separator() With {.Name = "Separator100"}
-        Me.TOG_3D_PassWedge = New Elegant.Ui.ToggleButton() With {.Name = "TOG_3D_PassWedge", .Text = "3D PassWedge"}
+        Me.TOG_3D_PassWedge = New Elegant.Ui.ToggleButton() With {.Name = "TOG_3D_PassWedge", .Text = "3D Passive Wedge"}
         Me.Separator101 = New Elegant.Ui.Separator() With {.Name = "Separator101"}
-        Me.TOG_UpdateSu = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UpdateSu", .Text = "UpdateSu"}
+        Me.TOG_UpdateSu = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UpdateSu", .Text = "Update Su Every Stage"}
         Me.TXT_ToeMinFS_CANT = New Elegant.Ui.TextBox() With {.Name = "TXT_ToeMinFS_CANT", .LabelText = "Min FS", .TextEditorWidth = 50, .Size = New System.Drawing.Size(100, 20)}
         Me.BTN_HydWaleSections = New Elegant.Ui.Button() With {.Name = "BTN_HydWaleSections", .Text = "HydWaleSections"}
-        Me.BTN_DRIVE_KaMULT = New Elegant.Ui.Button() With {.Name = "BTN_DRIVE_KaMULT", .Text = "DRIVE KaMULT"}
+        Me.BTN_DRIVE_KaMULT = New Elegant.Ui.Button() With {.Name = "BTN_DRIVE_KaMULT", .Text = "Ka Multiplier"}
         Me.Separator102 = New Elegant.Ui.Separator() With {.Name = "Separator102"}
-        Me.RBTM_Water_BalanceThick = New Elegant.Ui.Button() With {.Name = "RBTM_Water_BalanceThick", .Text = "Water BalanceThick"}
+        Me.RBTM_Water_BalanceThick = New Elegant.Ui.Button() With {.Name = "RBTM_Water_BalanceThick", .Text = "Balanced with Wall Thickness"}
         Me.Separator103 = New Elegant.Ui.Separator() With {.Name = "Separator103"}
         Me.Separator104 = New Elegant.Ui.Separator() With {.Name = "Separator104"}
-        Me.RBTM_Drained_TOTALSTRESS = New Elegant.Ui.Button() With {.Name = "RBTM_Drained_TOTALSTRESS", .Text = "Drained TOTALSTRESS"}
+        Me.RBTM_Drained_TOTALSTRESS = New Elegant.Ui.Button() With {.Name = "RBTM_Drained_TOTALSTRESS", .Text = "Total Stress"}
         Me.Separator105 = New Elegant.Ui.Separator() With {.Name = "Separator105"}
-        Me.TOG_NetWaterPressures = New Elegant.Ui.ToggleButton() With {.Name = "TOG_NetWaterPressures", .Text = "NetWaterPressures"}
+        Me.TOG_NetWaterPressures = New Elegant.Ui.ToggleButton() With {.Name = "TOG_NetWaterPressures", .Text = "Net Water Pressures"}
         Me.ButtonGenerateTriangles = New System.Windows.Forms.Button() With {.Name = "ButtonGenerateTriangles", .Text = "ButtonGenerateTriangles", .Location = New System.Drawing.Point(3, 3)}
-        Me.TOG_SLP_ANAL_ORDINARY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLP_ANAL_ORDINARY", .Text = "SLP ANAL ORDINARY"}
-        Me.RBTN_Results_ShTotal = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_ShTotal", .Text = "ShTotal"}
+        Me.TOG_SLP_ANAL_ORDINARY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLP_ANAL_ORDINARY", .Text = "Ordinary"}
+        Me.RBTN_Results_ShTotal = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_ShTotal", .Text = "Total Pressures"}
         Me.Separator106 = New Elegant.Ui.Separator() With {.Name = "Separator106"}
-        Me.BTN_SLP_CENTER_PT_LOW_SUPPORT = New Elegant.Ui.Button() With {.Name = "BTN_SLP_CENTER_PT_LOW_SUPPORT", .Text = "SLP CENTER PT LOW SUPPORT"}
-        Me.BTN_SLP_CENTER_PT_LOW_SUPPORT_R = New Elegant.Ui.Button() With {.Name = "BTN_SLP_CENTER_PT_LOW_SUPPORT_R", .Text = "SLP CENTER PT LOW SUPPORT R"}
+        Me.BTN_SLP_CENTER_PT_LOW_SUPPORT = New Elegant.Ui.Button() With {.Name = "BTN_SLP_CENTER_PT_LOW_SUPPORT", .Text = "Center at Lowest Support"}
+        Me.BTN_SLP_CENTER_PT_LOW_SUPPORT_R = New Elegant.Ui.Button() With {.Name = "BTN_SLP_CENTER_PT_LOW_SUPPORT_R", .Text = "Center at Lowest Support, Right"}
         Me.SPLT_TIEBACK_STR_MODE = New Elegant.Ui.SplitButton() With {.Name = "SPLT_TIEBACK_STR_MODE", .Text = "TIEBACK STR MODE"}
         Me.PopupMenu68 = New Elegant.Ui.PopupMenu()
-        Me.TOG_TB_STR_DEFAULT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TB_STR_DEFAULT", .Text = "TB STR DEFAULT", .Tag = 0}
-        Me.TOG_TB_STR_Custom = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TB_STR_Custom", .Text = "TB STR Custom", .Tag = 1}
-        Me.TOG_TB_STR_CODE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TB_STR_CODE", .Text = "TB STR CODE", .Tag = 2}
+        Me.TOG_TB_STR_DEFAULT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TB_STR_DEFAULT", .Text = "Default", .Tag = 0}
+        Me.TOG_TB_STR_Custom = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TB_STR_Custom", .Text = "Custom", .Tag = 1}
+        Me.TOG_TB_STR_CODE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TB_STR_CODE", .Text = "Code", .Tag = 2}
         Me.ButtonGenerateHoloLink = New System.Windows.Forms.Button() With {.Name = "ButtonGenerateHoloLink", .Text = "ButtonGenerateHoloLink", .Location = New System.Drawing.Point(3, 29)}
         Me.TOG_ShowSPT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ShowSPT", .Text = "ShowSPT"}
         Me.Separator74 = New Elegant.Ui.Separator() With {.Name = "Separator74"}
         Me.BTN_Est_FromSPT = New Elegant.Ui.Button() With {.Name = "BTN_Est_FromSPT", .Text = "Est FromSPT"}
         Me.RBTM_STR_Standard_6 = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_6", .Text = "Australia"}
-        Me.TOG_FS_embed_Circ = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FS_embed_Circ", .Text = "FS embed Circ"}
+        Me.TOG_FS_embed_Circ = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FS_embed_Circ", .Text = "Circular Embedment FS"}
         Me.BTN_Settle3D = New Elegant.Ui.Button() With {.Name = "BTN_Settle3D", .Text = "Settle3D"}
         Me.BTN_DamageSettings = New Elegant.Ui.Button() With {.Name = "BTN_DamageSettings", .Text = "DamageSettings"}
         Me.PAN_SPEECH = New System.Windows.Forms.Panel() With {.Name = "PAN_SPEECH", .Location = New System.Drawing.Point(3, 55)}
         Me.TOG_Speech = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Speech", .Text = "Speech"}
         Me.TXT_Speech = New System.Windows.Forms.TextBox() With {.Name = "TXT_Speech", .Location = New System.Drawing.Point(3, 3)}
-        Me.BTN_Drive_GermanEAB = New Elegant.Ui.Button() With {.Name = "BTN_Drive_GermanEAB", .Text = "Drive GermanEAB"}
-        Me.SPL_BORING_SHOW = New Elegant.Ui.SplitButton() With {.Name = "SPL_BORING_SHOW", .Text = "SPL BORING SHOW"}
+        Me.BTN_Drive_GermanEAB = New Elegant.Ui.Button() With {.Name = "BTN_Drive_GermanEAB", .Text = "German EAB"}
+        Me.SPL_BORING_SHOW = New Elegant.Ui.SplitButton() With {.Name = "SPL_BORING_SHOW", .Text = "Show Boring"}
         Me.PopupMenu46 = New Elegant.Ui.PopupMenu()
-        Me.BTN_BOR_EXACT = New Elegant.Ui.Button() With {.Name = "BTN_BOR_EXACT", .Text = "BOR EXACT", .Tag = BoringShow_OnActualLocation}
-        Me.BTN_BOR_SIDE = New Elegant.Ui.Button() With {.Name = "BTN_BOR_SIDE", .Text = "BOR SIDE", .Tag = BoringShow_OnSide}
-        Me.BTN_BOR_SIDE_TABLE = New Elegant.Ui.Button() With {.Name = "BTN_BOR_SIDE_TABLE", .Text = "BOR SIDE TABLE", .Tag = BoringShow_OnSideAndTable}
-        Me.BTN_GenHoloItems = New Elegant.Ui.Button() With {.Name = "BTN_GenHoloItems", .Text = "GenHoloItems"}
+        Me.BTN_BOR_EXACT = New Elegant.Ui.Button() With {.Name = "BTN_BOR_EXACT", .Text = "Boring at Position", .Tag = BoringShow_OnActualLocation}
+        Me.BTN_BOR_SIDE = New Elegant.Ui.Button() With {.Name = "BTN_BOR_SIDE", .Text = "Boring at Side", .Tag = BoringShow_OnSide}
+        Me.BTN_BOR_SIDE_TABLE = New Elegant.Ui.Button() With {.Name = "BTN_BOR_SIDE_TABLE", .Text = "Boring Table at Side", .Tag = BoringShow_OnSideAndTable}
+        Me.BTN_GenHoloItems = New Elegant.Ui.Button() With {.Name = "BTN_GenHoloItems", .Text = "Holo Link"}
         Me.TOG_CNmethodStiffness = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CNmethodStiffness", .Text = "CNmethodStiffness"}
         Me.Panel13 = New Elegant.Ui.Panel() With {.Name = "Panel13"}
         Me.Panel14 = New Elegant.Ui.Panel() With {.Name = "Panel14"}
@@ -1013,21 +1013,21 @@ Partial Class DeepMainElegant
         Me.TOG_FEM_DX = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_DX", .Text = "FEM DX", .Tag = FEM_Plotter.RES_DX}
         Me.TOG_FEM_DZ = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_DZ", .Text = "FEM DZ", .Tag = FEM_Plotter.RES_DZ}
         Me.SeparatorFEM = New Elegant.Ui.Separator() With {.Name = "SeparatorFEM"}
-        Me.RBTM_Analysis_FEM = New Elegant.Ui.Button() With {.Name = "RBTM_Analysis_FEM", .Text = "Analysis FEM"}
-        Me.RBTM_Analysis_FEM_LEM = New Elegant.Ui.Button() With {.Name = "RBTM_Analysis_FEM_LEM", .Text = "Analysis FEM LEM"}
+        Me.RBTM_Analysis_FEM = New Elegant.Ui.Button() With {.Name = "RBTM_Analysis_FEM", .Text = "Finite Elements"}
+        Me.RBTM_Analysis_FEM_LEM = New Elegant.Ui.Button() With {.Name = "RBTM_Analysis_FEM_LEM", .Text = "LEM + FEM"}
         Me.Separator107 = New Elegant.Ui.Separator() With {.Name = "Separator107"}
         Me.TOG_TOE_FS_UseTipResistance = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TOE_FS_UseTipResistance", .Text = "TOE FS UseTipResistance"}
         Me.BTN_OPT_SUPPORT_LOCATIONS = New Elegant.Ui.Button() With {.Name = "BTN_OPT_SUPPORT_LOCATIONS", .Text = "OPT SUPPORT LOCATIONS"}
-        Me.RBTM_RES_D_DM72 = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_DM72", .Text = "RES D DM72"}
-        Me.RBTM_RES_D2_DM72 = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D2_DM72", .Text = "RES D2 DM72"}
+        Me.RBTM_RES_D_DM72 = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_DM72", .Text = "DM72"}
+        Me.RBTM_RES_D2_DM72 = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D2_DM72", .Text = "DM72"}
         Me.Separator108 = New Elegant.Ui.Separator() With {.Name = "Separator108"}
         Me.TOG_FS_TIP_WEDGE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FS_TIP_WEDGE", .Text = "FS TIP WEDGE"}
         Me.TOG_FE_DEFORMED_MESH = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FE_DEFORMED_MESH", .Text = "FE DEFORMED MESH", .Tag = FEM_Plotter.RES_DEFORMATION}
         Me.TOG_FE_YIELD_POINTS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FE_YIELD_POINTS", .Text = "FE YIELD POINTS", .Tag = FEM_Plotter.RES_YIELDEDELEMENTS}
-        Me.BTN_CheckUpdates = New Elegant.Ui.Button() With {.Name = "BTN_CheckUpdates", .Text = "CheckUpdates"}
+        Me.BTN_CheckUpdates = New Elegant.Ui.Button() With {.Name = "BTN_CheckUpdates", .Text = "Check Updates"}
         Me.RBTM_STR_Standard_1_CAN = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_1_CAN", .Text = "CAN"}
         Me.SeparatorDM = New Elegant.Ui.Separator() With {.Name = "SeparatorDM"}
-        Me.BTN_ImpactLoads = New Elegant.Ui.Button() With {.Name = "BTN_ImpactLoads", .Text = "ImpactLoads"}
+        Me.BTN_ImpactLoads = New Elegant.Ui.Button() With {.Name = "BTN_ImpactLoads", .Text = "Impact Loads"}
         Me.BTN_ViewInHoloDeepEX = New Elegant.Ui.Button() With {.Name = "BTN_ViewInHoloDeepEX", .Text = "ViewInHoloDeepEX"}
         Me.BTN_GetHoloDeepEX = New Elegant.Ui.Button() With {.Name = "BTN_GetHoloDeepEX", .Text = "GetHoloDeepEX"}
         Me.TOG_3D_SECTIONS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_3D_SECTIONS", .Text = "3D SECTIONS"}
@@ -1037,45 +1037,45 @@ Partial Class DeepMainElegant
         Me.CNTM_R3D_ACT = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "CNTM_R3D_ACT", .Text = "R3D ACT"}
         Me.CNTM_R3D_DEACT = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "CNTM_R3D_DEACT", .Text = "R3D DEACT"}
         Me.Separator109 = New Elegant.Ui.Separator() With {.Name = "Separator109"}
-        Me.TOG_EQ_ActiveCFS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EQ_ActiveCFS", .Text = "EQ ActiveCFS"}
+        Me.TOG_EQ_ActiveCFS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EQ_ActiveCFS", .Text = "Seismic Active Wedge"}
         Me.TOG_SLP_USERAUTOSTART = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLP_USERAUTOSTART", .Text = "SLP USERAUTOSTART"}
         Me.TOG_SLP_DRAW_USERAUTOSTART = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLP_DRAW_USERAUTOSTART", .Text = "SLP DRAW USERAUTOSTART"}
-        Me.TOG_EQ_MO_TO_ROCK = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EQ_MO_TO_ROCK", .Text = "EQ MO TO ROCK"}
-        Me.BTN_MinDrivingPressures = New Elegant.Ui.Button() With {.Name = "BTN_MinDrivingPressures", .Text = "MinDrivingPressures"}
+        Me.TOG_EQ_MO_TO_ROCK = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EQ_MO_TO_ROCK", .Text = "M-O to Rock"}
+        Me.BTN_MinDrivingPressures = New Elegant.Ui.Button() With {.Name = "BTN_MinDrivingPressures", .Text = "Min Driving Pressures"}
         Me.DRP_3D_DRAW = New Elegant.Ui.DropDown() With {.Name = "DRP_3D_DRAW", .Text = "3D DRAW"}
         Me.PopupMenu69 = New Elegant.Ui.PopupMenu()
         Me.TOG_DRAW_3D_WALESTRUTCONFIG = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_3D_WALESTRUTCONFIG", .Text = "DRAW 3D WALESTRUTCONFIG"}
         Me.TOG_DRAW_3D_PERIMETER = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_3D_PERIMETER", .Text = "DRAW 3D PERIMETER"}
         Me.TOG_3D_SNAP = New Elegant.Ui.ToggleButton() With {.Name = "TOG_3D_SNAP", .Text = "3D SNAP"}
         Me.BTN_Calc3D_Settings = New Elegant.Ui.Button() With {.Name = "BTN_Calc3D_Settings", .Text = "Calc3D Settings"}
-        Me.BTN_Drive_WMATA = New Elegant.Ui.Button() With {.Name = "BTN_Drive_WMATA", .Text = "Drive WMATA"}
+        Me.BTN_Drive_WMATA = New Elegant.Ui.Button() With {.Name = "BTN_Drive_WMATA", .Text = "WMATA"}
         Me.Separator110 = New Elegant.Ui.Separator() With {.Name = "Separator110"}
         Me.BTN_LEM_WMATA = New Elegant.Ui.Button() With {.Name = "BTN_LEM_WMATA", .Text = "LEM WMATA", .Tag = 4}
         Me.MNU_UseRightWall = New Elegant.Ui.SplitButton() With {.Name = "MNU_UseRightWall", .Text = "UseRightWall"}
         Me.PopupMenu70 = New Elegant.Ui.PopupMenu()
-        Me.BTN_ADD_WALLRIGHT = New Elegant.Ui.Button() With {.Name = "BTN_ADD_WALLRIGHT", .Text = "ADD WALLRIGHT"}
-        Me.BTN_DELETE_WALL_RIGHT = New Elegant.Ui.Button() With {.Name = "BTN_DELETE_WALL_RIGHT", .Text = "DELETE WALL RIGHT"}
+        Me.BTN_ADD_WALLRIGHT = New Elegant.Ui.Button() With {.Name = "BTN_ADD_WALLRIGHT", .Text = "Add Right Wall"}
+        Me.BTN_DELETE_WALL_RIGHT = New Elegant.Ui.Button() With {.Name = "BTN_DELETE_WALL_RIGHT", .Text = "Delete Right Wall"}
         Me.Panel20 = New Elegant.Ui.Panel() With {.Name = "Panel20"}
         Me.CBX_PileAnalysisProfile = New Elegant.Ui.ComboBox() With {.Name = "CBX_PileAnalysisProfile"}
-        Me.BTN_EditPileAnalysisProfile = New Elegant.Ui.Button() With {.Name = "BTN_EditPileAnalysisProfile", .Text = "EditPileAnalysisProfile"}
+        Me.BTN_EditPileAnalysisProfile = New Elegant.Ui.Button() With {.Name = "BTN_EditPileAnalysisProfile", .Text = "Edit Pile Profile"}
         Me.Separator111 = New Elegant.Ui.Separator() With {.Name = "Separator111"}
         Me.BTN_ResetSurface3D_Anchors = New Elegant.Ui.Button() With {.Name = "BTN_ResetSurface3D_Anchors", .Text = "ResetSurface3D Anchors"}
         Me.Separator112 = New Elegant.Ui.Separator() With {.Name = "Separator112"}
-        Me.BTN_FEM_OPT = New Elegant.Ui.Button() With {.Name = "BTN_FEM_OPT", .Text = "FEM OPT"}
+        Me.BTN_FEM_OPT = New Elegant.Ui.Button() With {.Name = "BTN_FEM_OPT", .Text = "FEM Options"}
         Me.Separator113 = New Elegant.Ui.Separator() With {.Name = "Separator113"}
         Me.TOG_FS_ROT_NETMETHOD = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FS_ROT_NETMETHOD", .Text = "FS ROT NETMETHOD"}
         Me.Separator114 = New Elegant.Ui.Separator() With {.Name = "Separator114"}
         Me.Separator115 = New Elegant.Ui.Separator() With {.Name = "Separator115"}
-        Me.BTN_PassiveSofteningOpt = New Elegant.Ui.Button() With {.Name = "BTN_PassiveSofteningOpt", .Text = "PassiveSofteningOpt"}
-        Me.TOG_ADD_TRAIN_LOAD = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ADD_TRAIN_LOAD", .Text = "ADD TRAIN LOAD"}
+        Me.BTN_PassiveSofteningOpt = New Elegant.Ui.Button() With {.Name = "BTN_PassiveSofteningOpt", .Text = "Passive Softening"}
+        Me.TOG_ADD_TRAIN_LOAD = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ADD_TRAIN_LOAD", .Text = "Add Train Load"}
         Me.TOG_FEM_Uexcess = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_Uexcess", .Text = "FEM Uexcess", .Tag = FEM_Plotter.RES_WATER_EXCESPOREPRESSURE}
         Me.Separator116 = New Elegant.Ui.Separator() With {.Name = "Separator116"}
         Me.BTN_EditBearingPlates = New Elegant.Ui.Button() With {.Name = "BTN_EditBearingPlates", .Text = "EditBearingPlates"}
         Me.TimerVoice = New System.Windows.Forms.Timer()
-        Me.BTN_SteppedWalls_Opt = New Elegant.Ui.Button() With {.Name = "BTN_SteppedWalls_Opt", .Text = "SteppedWalls Opt"}
+        Me.BTN_SteppedWalls_Opt = New Elegant.Ui.Button() With {.Name = "BTN_SteppedWalls_Opt", .Text = "Stepped Walls"}
         Me.Separator117 = New Elegant.Ui.Separator() With {.Name = "Separator117"}
-        Me.BTN_RollerLoads = New Elegant.Ui.Button() With {.Name = "BTN_RollerLoads", .Text = "RollerLoads"}
-        Me.BTN_FEM_STAGE_OPTIONS = New Elegant.Ui.Button() With {.Name = "BTN_FEM_STAGE_OPTIONS", .Text = "FEM STAGE OPTIONS"}
+        Me.BTN_RollerLoads = New Elegant.Ui.Button() With {.Name = "BTN_RollerLoads", .Text = "Roller Loads"}
+        Me.BTN_FEM_STAGE_OPTIONS = New Elegant.Ui.Button() With {.Name = "BTN_FEM_STAGE_OPTIONS", .Text = "FEM Stage Options"}
         Me.DRP_Opt3D = New Elegant.Ui.DropDown() With {.Name = "DRP_Opt3D", .Text = "Opt3D"}
         Me.PopupMenu71 = New Elegant.Ui.PopupMenu()
         Me.BTN_OptSTRUTS3D_Exist = New Elegant.Ui.Button() With {.Name = "BTN_OptSTRUTS3D_Exist", .Text = "OptSTRUTS3D Exist"}
@@ -1095,9 +1095,9 @@ Partial Class DeepMainElegant
         Me.BTN_3D_ActivateCurrentStage = New Elegant.Ui.Button() With {.Name = "BTN_3D_ActivateCurrentStage", .Text = "3D ActivateCurrentStage"}
         Me.Separator3DaddDel = New Elegant.Ui.Separator() With {.Name = "Separator3DaddDel"}
         Me.BTN_3D_AddNewSupportLevel = New Elegant.Ui.Button() With {.Name = "BTN_3D_AddNewSupportLevel", .Text = "3D AddNewSupportLevel"}
-        Me.RBTM_Drive_TwoStepUser = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_TwoStepUser", .Text = "Drive TwoStepUser"}
-        Me.RBTM_Drive_NYC_DEP = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_NYC_DEP", .Text = "Drive NYC DEP"}
-        Me.BTN_BelowExcNYCDEP = New Elegant.Ui.Button() With {.Name = "BTN_BelowExcNYCDEP", .Text = "BelowExcNYCDEP"}
+        Me.RBTM_Drive_TwoStepUser = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_TwoStepUser", .Text = "Two Step User"}
+        Me.RBTM_Drive_NYC_DEP = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_NYC_DEP", .Text = "NYC DEP"}
+        Me.BTN_BelowExcNYCDEP = New Elegant.Ui.Button() With {.Name = "BTN_BelowExcNYCDEP", .Text = "NYC DEP"}
         Me.BTN_TimberStrutSections = New Elegant.Ui.Button() With {.Name = "BTN_TimberStrutSections", .Text = "TimberStrutSections"}
     End Sub
 
@@ -1119,7 +1119,7 @@ Partial Class DeepMainElegant
         Me.TOG_DrawSlabElem = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawSlabElem", .Text = "DrawSlabElem"}
         Me.ToggleButton1 = New Elegant.Ui.ToggleButton() With {.Name = "ToggleButton1", .Text = "gleButton1", .Visible = False}
         Me.TOG_DrawPileElem = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawPileElem", .Text = "DrawPileElem"}
-        Me.RTB_AutoITA_EQ = New Elegant.Ui.Button() With {.Name = "RTB_AutoITA_EQ", .Text = "RTB AutoITA EQ"}
+        Me.RTB_AutoITA_EQ = New Elegant.Ui.Button() With {.Name = "RTB_AutoITA_EQ", .Text = "Auto Italian Seismic"}
         Me.TOG_CANT_CALTRANS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CANT_CALTRANS", .Text = "CANT CALTRANS"}
         Me.Separator127 = New Elegant.Ui.Separator() With {.Name = "Separator127"}
         Me.TOG_DrawWallSegment3D = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawWallSegment3D", .Text = "DrawWallSegment3D"}
@@ -1128,70 +1128,70 @@ Partial Class DeepMainElegant
         Me.BTN_ViewStatSoil = New Elegant.Ui.Button() With {.Name = "BTN_ViewStatSoil", .Text = "ViewStatSoil"}
         Me.SPLT_CPT = New Elegant.Ui.SplitButton() With {.Name = "SPLT_CPT", .Text = "CPT"}
         Me.PopupMenu72 = New Elegant.Ui.PopupMenu()
-        Me.TOG_CPT_qt2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CPT_qt2", .Text = "CPT qt2"}
-        Me.TOG_CPT_SBTn2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CPT_SBTn2", .Text = "CPT SBTn2"}
-        Me.TOG_CPT_fs2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CPT_fs2", .Text = "CPT fs2"}
-        Me.TOG_CPT_u22 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CPT_u22", .Text = "CPT u22"}
-        Me.SPLT_STATISTICAL_RES = New Elegant.Ui.SplitButton() With {.Name = "SPLT_STATISTICAL_RES", .Text = "STATISTICAL RES"}
+        Me.TOG_CPT_qt2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CPT_qt2", .Text = "CPT qt"}
+        Me.TOG_CPT_SBTn2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CPT_SBTn2", .Text = "CPT SBTn"}
+        Me.TOG_CPT_fs2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CPT_fs2", .Text = "CPT fs"}
+        Me.TOG_CPT_u22 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CPT_u22", .Text = "CPT u2"}
+        Me.SPLT_STATISTICAL_RES = New Elegant.Ui.SplitButton() With {.Name = "SPLT_STATISTICAL_RES", .Text = "Soil Estimates"}
         Me.PopupMenu73 = New Elegant.Ui.PopupMenu()
         Me.Separator128 = New Elegant.Ui.Separator() With {.Name = "Separator128"}
-        Me.TOG_EST_DENSITY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EST_DENSITY", .Text = "EST DENSITY"}
-        Me.TOG_EST_FRICTION = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EST_FRICTION", .Text = "EST FRICTION"}
-        Me.TOG_EST_Su = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EST_Su", .Text = "EST Su"}
-        Me.TOG_EST_E = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EST_E", .Text = "EST E"}
+        Me.TOG_EST_DENSITY = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EST_DENSITY", .Text = "Density"}
+        Me.TOG_EST_FRICTION = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EST_FRICTION", .Text = "Friction"}
+        Me.TOG_EST_Su = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EST_Su", .Text = "Su"}
+        Me.TOG_EST_E = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EST_E", .Text = "E"}
         Me.Separator129 = New Elegant.Ui.Separator() With {.Name = "Separator129"}
-        Me.TOG_EST_ShowPTvals = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EST_ShowPTvals", .Text = "EST ShowPTvals"}
-        Me.TOG_EST_SHOW_LEGEND = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EST_SHOW_LEGEND", .Text = "EST SHOW LEGEND"}
-        Me.TOG_EST_DR = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EST_DR", .Text = "EST DR"}
-        Me.TOG_EST_e50 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EST_e50", .Text = "EST e50"}
-        Me.TOG_EST_Kreese = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EST_Kreese", .Text = "EST Kreese"}
-        Me.TOG_OCR_EST = New Elegant.Ui.ToggleButton() With {.Name = "TOG_OCR_EST", .Text = "OCR EST"}
-        Me.TOG_EST_BONDS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EST_BONDS", .Text = "EST BONDS"}
-        Me.BTN_SOILEST_PLAN = New Elegant.Ui.Button() With {.Name = "BTN_SOILEST_PLAN", .Text = "SOILEST PLAN"}
+        Me.TOG_EST_ShowPTvals = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EST_ShowPTvals", .Text = "Show Point Values"}
+        Me.TOG_EST_SHOW_LEGEND = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EST_SHOW_LEGEND", .Text = "Show Legend"}
+        Me.TOG_EST_DR = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EST_DR", .Text = "Dr"}
+        Me.TOG_EST_e50 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EST_e50", .Text = "e50"}
+        Me.TOG_EST_Kreese = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EST_Kreese", .Text = "k Reese"}
+        Me.TOG_OCR_EST = New Elegant.Ui.ToggleButton() With {.Name = "TOG_OCR_EST", .Text = "OCR"}
+        Me.TOG_EST_BONDS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EST_BONDS", .Text = "Bonds"}
+        Me.BTN_SOILEST_PLAN = New Elegant.Ui.Button() With {.Name = "BTN_SOILEST_PLAN", .Text = "Plan View"}
         Me.Separator130 = New Elegant.Ui.Separator() With {.Name = "Separator130"}
         Me.BTN_Atterberg_limits = New Elegant.Ui.Button() With {.Name = "BTN_Atterberg_limits", .Text = "Atterberg limits"}
         Me.Separator131 = New Elegant.Ui.Separator() With {.Name = "Separator131"}
-        Me.TOG_Show_AtterbergLimits = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Show_AtterbergLimits", .Text = "Show AtterbergLimits"}
-        Me.BTN_OCR_TESTS = New Elegant.Ui.Button() With {.Name = "BTN_OCR_TESTS", .Text = "OCR TESTS"}
+        Me.TOG_Show_AtterbergLimits = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Show_AtterbergLimits", .Text = "Show Atterberg Limits"}
+        Me.BTN_OCR_TESTS = New Elegant.Ui.Button() With {.Name = "BTN_OCR_TESTS", .Text = "OCR Tests"}
         Me.TOG_Show_OCR_Tests = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Show_OCR_Tests", .Text = "Show OCR Tests"}
         Me.TOG_TestsTableView = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TestsTableView", .Text = "TestsTableView"}
         Me.Panel21 = New System.Windows.Forms.Panel() With {.Name = "Panel21", .Location = New System.Drawing.Point(3, 29)}
-        Me.BTN_SOIL_EST_MAP_DOWN = New Elegant.Ui.Button() With {.Name = "BTN_SOIL_EST_MAP_DOWN", .Text = "SOIL EST MAP DOWN"}
-        Me.BTN_SOIL_EST_MAP_UP = New Elegant.Ui.Button() With {.Name = "BTN_SOIL_EST_MAP_UP", .Text = "SOIL EST MAP UP"}
+        Me.BTN_SOIL_EST_MAP_DOWN = New Elegant.Ui.Button() With {.Name = "BTN_SOIL_EST_MAP_DOWN", .Text = "Map Down"}
+        Me.BTN_SOIL_EST_MAP_UP = New Elegant.Ui.Button() With {.Name = "BTN_SOIL_EST_MAP_UP", .Text = "Map Up"}
         Me.Separator132_P = New Elegant.Ui.Separator() With {.Name = "Separator132_P"}
-        Me.RBTM_RES_D_EC7 = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_EC7", .Text = "RES D EC7"}
-        Me.RBTM_RES_D_EC7_Orr = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_EC7_Orr", .Text = "RES D EC7 Orr"}
+        Me.RBTM_RES_D_EC7 = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_EC7", .Text = "EC7"}
+        Me.RBTM_RES_D_EC7_Orr = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_EC7_Orr", .Text = "EC7 Orr"}
         Me.Separator132bb = New Elegant.Ui.Separator() With {.Name = "Separator132bb"}
-        Me.RBTM_RES_D_EC72 = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_EC72", .Text = "RES D EC72"}
-        Me.RBTM_RES_D_EC7_Orr2 = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_EC7_Orr2", .Text = "RES D EC7 Orr2"}
-        Me.BTN_MODS = New Elegant.Ui.Button() With {.Name = "BTN_MODS", .Text = "MODS"}
-        Me.BTN_Drive_AASHTO = New Elegant.Ui.Button() With {.Name = "BTN_Drive_AASHTO", .Text = "Drive AASHTO"}
+        Me.RBTM_RES_D_EC72 = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_EC72", .Text = "EC7"}
+        Me.RBTM_RES_D_EC7_Orr2 = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_EC7_Orr2", .Text = "EC7 Orr"}
+        Me.BTN_MODS = New Elegant.Ui.Button() With {.Name = "BTN_MODS", .Text = "Modules"}
+        Me.BTN_Drive_AASHTO = New Elegant.Ui.Button() With {.Name = "BTN_Drive_AASHTO", .Text = "AASHTO"}
         Me.DRP_FEM_Arrows = New Elegant.Ui.DropDown() With {.Name = "DRP_FEM_Arrows", .Text = "FEM Arrows"}
         Me.PopupMenu74 = New Elegant.Ui.PopupMenu()
-        Me.TOG_FEM_DISP_NO_ARROWS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_DISP_NO_ARROWS", .Text = "FEM DISP NO ARROWS"}
-        Me.TOG_FEM_DISP_COMB = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_DISP_COMB", .Text = "FEM DISP COMB"}
-        Me.TOG_FEM_DISP_DX = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_DISP_DX", .Text = "FEM DISP DX"}
-        Me.TOG_FEM_DISP_DZ = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_DISP_DZ", .Text = "FEM DISP DZ"}
+        Me.TOG_FEM_DISP_NO_ARROWS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_DISP_NO_ARROWS", .Text = "No Arrows"}
+        Me.TOG_FEM_DISP_COMB = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_DISP_COMB", .Text = "Combined"}
+        Me.TOG_FEM_DISP_DX = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_DISP_DX", .Text = "DX"}
+        Me.TOG_FEM_DISP_DZ = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_DISP_DZ", .Text = "DZ"}
         Me.Separator132 = New Elegant.Ui.Separator() With {.Name = "Separator132"}
-        Me.TOG_FEM_DISP_ARROWS_SHOWVALS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_DISP_ARROWS_SHOWVALS", .Text = "FEM DISP ARROWS SHOWVALS"}
-        Me.RTB_AutoFHWA = New Elegant.Ui.Button() With {.Name = "RTB_AutoFHWA", .Text = "RTB AutoFHWA"}
-        Me.RTB_BS8081_1989 = New Elegant.Ui.Button() With {.Name = "RTB_BS8081_1989", .Text = "RTB BS8081 1989"}
-        Me.BTN_AASHTO_GSBTW2 = New Elegant.Ui.Button() With {.Name = "BTN_AASHTO_GSBTW2", .Text = "AASHTO GSBTW2"}
-        Me.BTN_AASHTO_GFRP2 = New Elegant.Ui.Button() With {.Name = "BTN_AASHTO_GFRP2", .Text = "AASHTO GFRP2"}
+        Me.TOG_FEM_DISP_ARROWS_SHOWVALS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_DISP_ARROWS_SHOWVALS", .Text = "Show Values"}
+        Me.RTB_AutoFHWA = New Elegant.Ui.Button() With {.Name = "RTB_AutoFHWA", .Text = "Auto FHWA"}
+        Me.RTB_BS8081_1989 = New Elegant.Ui.Button() With {.Name = "RTB_BS8081_1989", .Text = "BS 8081 1989"}
+        Me.BTN_AASHTO_GSBTW2 = New Elegant.Ui.Button() With {.Name = "BTN_AASHTO_GSBTW2", .Text = "AASHTO GSBTW"}
+        Me.BTN_AASHTO_GFRP2 = New Elegant.Ui.Button() With {.Name = "BTN_AASHTO_GFRP2", .Text = "AASHTO GFRP"}
         Me.Separator133 = New Elegant.Ui.Separator() With {.Name = "Separator133"}
         Me.Separator134 = New Elegant.Ui.Separator() With {.Name = "Separator134"}
-        Me.BTN_WaveOptions = New Elegant.Ui.Button() With {.Name = "BTN_WaveOptions", .Text = "WaveOptions"}
-        Me.RBTN_Results_WavePressures = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_WavePressures", .Text = "WavePressures"}
-        Me.BTN_WAVE_OPTS = New Elegant.Ui.Button() With {.Name = "BTN_WAVE_OPTS", .Text = "WAVE OPTS"}
-        Me.BTN_InsertWallOnLeft = New Elegant.Ui.Button() With {.Name = "BTN_InsertWallOnLeft", .Text = "InsertWallOnLeft"}
-        Me.BTN_SCODES_GEN_BS_6349 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_BS_6349", .Text = "SCODES GEN BS 6349"}
-        Me.TOG_TIDAL = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TIDAL", .Text = "TIDAL"}
-        Me.SPLT_BEARING_CAP = New Elegant.Ui.SplitButton() With {.Name = "SPLT_BEARING_CAP", .Text = "BEARING CAP"}
+        Me.BTN_WaveOptions = New Elegant.Ui.Button() With {.Name = "BTN_WaveOptions", .Text = "Wave Options"}
+        Me.RBTN_Results_WavePressures = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_WavePressures", .Text = "Wave Pressures"}
+        Me.BTN_WAVE_OPTS = New Elegant.Ui.Button() With {.Name = "BTN_WAVE_OPTS", .Text = "Wave Options"}
+        Me.BTN_InsertWallOnLeft = New Elegant.Ui.Button() With {.Name = "BTN_InsertWallOnLeft", .Text = "Insert Wall on Left"}
+        Me.BTN_SCODES_GEN_BS_6349 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_BS_6349", .Text = "BS 6349"}
+        Me.TOG_TIDAL = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TIDAL", .Text = "Tidal"}
+        Me.SPLT_BEARING_CAP = New Elegant.Ui.SplitButton() With {.Name = "SPLT_BEARING_CAP", .Text = "Bearing Capacity"}
         Me.PopupMenu75 = New Elegant.Ui.PopupMenu()
-        Me.TOG_BC_Vesic_1973 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_BC_Vesic_1973", .Text = "BC Vesic 1973"}
-        Me.TOG_BC_Meyerhoff_1963 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_BC_Meyerhoff_1963", .Text = "BC Meyerhoff 1963"}
-        Me.TOG_BC_HANSEN_1970 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_BC_HANSEN_1970", .Text = "BC HANSEN 1970"}
-        Me.TOG_BC_EC7 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_BC_EC7", .Text = "BC EC7"}
+        Me.TOG_BC_Vesic_1973 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_BC_Vesic_1973", .Text = "Vesic 1973"}
+        Me.TOG_BC_Meyerhoff_1963 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_BC_Meyerhoff_1963", .Text = "Meyerhof 1963"}
+        Me.TOG_BC_HANSEN_1970 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_BC_HANSEN_1970", .Text = "Hansen 1970"}
+        Me.TOG_BC_EC7 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_BC_EC7", .Text = "EC7"}
         Me.TOG_ADD_RAKER_PILE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ADD_RAKER_PILE", .Text = "ADD RAKER PILE"}
         Me.Separator135 = New Elegant.Ui.Separator() With {.Name = "Separator135"}
         Me.TOG_DAMAGE_COST_DO_NOT_PERFORM = New Elegant.Ui.CheckBox() With {.Name = "TOG_DAMAGE_COST_DO_NOT_PERFORM", .Text = "DAMAGE COST DO NOT PERFORM"}
@@ -1204,9 +1204,9 @@ Partial Class DeepMainElegant
         Me.TOG_DRAW_TUNNEL = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_TUNNEL", .Text = "DRAW TUNNEL"}
         Me.TOG_DRAW_TUNNEL_3D = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_TUNNEL_3D", .Text = "DRAW TUNNEL 3D"}
         Me.BTN_GEN_CONNECTIONS_3D = New Elegant.Ui.Button() With {.Name = "BTN_GEN_CONNECTIONS_3D", .Text = "GEN CONNECTIONS 3D"}
-        Me.BTN_DriveCTA = New Elegant.Ui.Button() With {.Name = "BTN_DriveCTA", .Text = "DriveCTA"}
+        Me.BTN_DriveCTA = New Elegant.Ui.Button() With {.Name = "BTN_DriveCTA", .Text = "CTA"}
         Me.Separator138 = New Elegant.Ui.Separator() With {.Name = "Separator138"}
-        Me.TOG_EnableMultiThread = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EnableMultiThread", .Text = "EnableMultiThread"}
+        Me.TOG_EnableMultiThread = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EnableMultiThread", .Text = "Multi-threading"}
         Me.BTN_Cancel = New Elegant.Ui.Button() With {.Name = "BTN_Cancel", .Text = "Cancel"}
         Me.BTN_GenerateEndPlatesStruts = New Elegant.Ui.Button() With {.Name = "BTN_GenerateEndPlatesStruts", .Text = "GenerateEndPlatesStruts"}
         Me.btn_save_xml = New Elegant.Ui.Button() With {.Name = "btn_save_xml", .Text = "save xml"}
@@ -1221,12 +1221,12 @@ Partial Class DeepMainElegant
         Me.TOG_FEM_PERFORM_C_PHI = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_PERFORM_C_PHI", .Text = "FEM PERFORM C PHI"}
         Me.DRP_FE_SEC = New Elegant.Ui.DropDown() With {.Name = "DRP_FE_SEC", .Text = "FE SEC"}
         Me.PopupMenu76 = New Elegant.Ui.PopupMenu()
-        Me.TOG_DRAW_FE_SECTION = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_FE_SECTION", .Text = "DRAW FE SECTION"}
-        Me.TOG_FE_SECTIONS_HIDE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FE_SECTIONS_HIDE", .Text = "FE SECTIONS HIDE"}
-        Me.BTN_SOE_FOOTINGS_NL = New Elegant.Ui.Button() With {.Name = "BTN_SOE_FOOTINGS_NL", .Text = "SOE FOOTINGS NL"}
-        Me.TOG_DRAW_SOILZONE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_SOILZONE", .Text = "DRAW SOILZONE"}
+        Me.TOG_DRAW_FE_SECTION = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_FE_SECTION", .Text = "Draw Section"}
+        Me.TOG_FE_SECTIONS_HIDE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FE_SECTIONS_HIDE", .Text = "Hide Sections"}
+        Me.BTN_SOE_FOOTINGS_NL = New Elegant.Ui.Button() With {.Name = "BTN_SOE_FOOTINGS_NL", .Text = "Footings Non-linear"}
+        Me.TOG_DRAW_SOILZONE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_SOILZONE", .Text = "Draw Soil Zone"}
         Me.Separator140 = New Elegant.Ui.Separator() With {.Name = "Separator140"}
-        Me.BTN_SOILZONES_ERASE = New Elegant.Ui.Button() With {.Name = "BTN_SOILZONES_ERASE", .Text = "SOILZONES ERASE"}
+        Me.BTN_SOILZONES_ERASE = New Elegant.Ui.Button() With {.Name = "BTN_SOILZONES_ERASE", .Text = "Erase Soil Zones"}
         Me.TabMonitoring = New Elegant.Ui.RibbonTabPage() With {.Name = "TabMonitoring", .Text = "Monitoring"}
         Me.RGB_SiteMaster = New Elegant.Ui.RibbonGroup() With {.Name = "RGB_SiteMaster", .Text = "Site monitoring"}
         Me.BTN_Open_SiteMaster = New Elegant.Ui.Button() With {.Name = "BTN_Open_SiteMaster", .Text = "Open SiteMaster"}
@@ -1312,7 +1312,7 @@ Partial Class DeepMainElegant
         Me.BTN_SLOPE_CUSTOM_STAGE = New Elegant.Ui.Button() With {.Name = "BTN_SLOPE_CUSTOM_STAGE", .Text = "SLOPE CUSTOM STAGE"}
         Me.BTN_SlopeDoNotUseCustom = New Elegant.Ui.Button() With {.Name = "BTN_SlopeDoNotUseCustom", .Text = "SlopeDoNotUseCustom"}
         Me.BTN_ImportDeep2D = New Elegant.Ui.Button() With {.Name = "BTN_ImportDeep2D", .Text = "ImportDeep2D"}
-        Me.BTN_Drive_Schnabel1982 = New Elegant.Ui.Button() With {.Name = "BTN_Drive_Schnabel1982", .Text = "Drive Schnabel1982"}
+        Me.BTN_Drive_Schnabel1982 = New Elegant.Ui.Button() With {.Name = "BTN_Drive_Schnabel1982", .Text = "Schnabel 1982"}
         Me.Separator1440 = New Elegant.Ui.Separator() With {.Name = "Separator1440"}
         Me.TOG_Tunnel_Settlement = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Tunnel_Settlement", .Text = "Tunnel Settlement"}
         Me.TOG_Tunnel_Settlement_Consolidation = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Tunnel_Settlement_Consolidation", .Text = "Tunnel Settlement Consolidation"}
@@ -1449,7 +1449,7 @@ Partial Class DeepMainElegant
         Me.BTN_CALC_3DFRAME = New Elegant.Ui.Button() With {.Name = "BTN_CALC_3DFRAME", .Text = "CALC 3DFRAME"}
         Me.BTN_Calc3D_CostONLY = New Elegant.Ui.Button() With {.Name = "BTN_Calc3D_CostONLY", .Text = "Calc3D CostONLY"}
         Me.BTN_ExamineSTRwithinDIST = New Elegant.Ui.Button() With {.Name = "BTN_ExamineSTRwithinDIST", .Text = "ExamineSTRwithinDIST"}
-        Me.SPLT_Wizard2D = New Elegant.Ui.SplitButton() With {.Name = "SPLT_Wizard2D", .Text = "Wizard2D"}
+        Me.SPLT_Wizard2D = New Elegant.Ui.SplitButton() With {.Name = "SPLT_Wizard2D", .Text = "2D Wizard"}
         Me.PopupMenu92 = New Elegant.Ui.PopupMenu()
         Me.BTN_SOE_Wizard = New Elegant.Ui.Button() With {.Name = "BTN_SOE_Wizard", .Text = "SOE Wizard"}
         Me.BTN_BasementWiz = New Elegant.Ui.Button() With {.Name = "BTN_BasementWiz", .Text = "BasementWiz"}
@@ -1458,40 +1458,40 @@ Partial Class DeepMainElegant
 
     Private Sub InitializeComponentPart5()
         Me.Separator139SLB = New Elegant.Ui.Separator() With {.Name = "Separator139SLB"}
-        Me.BTN_3D_GEN_SLABS_AT_WALLPER = New Elegant.Ui.Button() With {.Name = "BTN_3D_GEN_SLABS_AT_WALLPER", .Text = "3D GEN SLABS AT WALLPER"}
-        Me.BTN_3D_GenAllSlabs = New Elegant.Ui.Button() With {.Name = "BTN_3D_GenAllSlabs", .Text = "3D GenAllSlabs"}
-        Me.BTN_GenBasementWalls = New Elegant.Ui.Button() With {.Name = "BTN_GenBasementWalls", .Text = "GenBasementWalls"}
-        Me.BTN_Gen_BasementWallsALL = New Elegant.Ui.Button() With {.Name = "BTN_Gen_BasementWallsALL", .Text = "Gen BasementWallsALL"}
-        Me.TOG_HIDE_EXTRUDED_STRUCTURES = New Elegant.Ui.ToggleButton() With {.Name = "TOG_HIDE_EXTRUDED_STRUCTURES", .Text = "HIDE EXTRUDED STRUCTURES"}
+        Me.BTN_3D_GEN_SLABS_AT_WALLPER = New Elegant.Ui.Button() With {.Name = "BTN_3D_GEN_SLABS_AT_WALLPER", .Text = "3D Slabs at Wall Perimeter"}
+        Me.BTN_3D_GenAllSlabs = New Elegant.Ui.Button() With {.Name = "BTN_3D_GenAllSlabs", .Text = "3D All Slabs"}
+        Me.BTN_GenBasementWalls = New Elegant.Ui.Button() With {.Name = "BTN_GenBasementWalls", .Text = "Basement Walls"}
+        Me.BTN_Gen_BasementWallsALL = New Elegant.Ui.Button() With {.Name = "BTN_Gen_BasementWallsALL", .Text = "All Basement Walls"}
+        Me.TOG_HIDE_EXTRUDED_STRUCTURES = New Elegant.Ui.ToggleButton() With {.Name = "TOG_HIDE_EXTRUDED_STRUCTURES", .Text = "Hide Extruded Structures"}
         Me.DRP_FEM_q = New Elegant.Ui.DropDown() With {.Name = "DRP_FEM_q", .Text = "FEM q"}
         Me.PopupMenu93 = New Elegant.Ui.PopupMenu()
-        Me.TOG_FEMQ_qx = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMQ_qx", .Text = "FEMQ qx", .Tag = FEM_Plotter.RES_Qx}
-        Me.TOG_FEMQ_qy = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMQ_qy", .Text = "FEMQ qy", .Tag = FEM_Plotter.RES_Qy}
-        Me.TOG_FEMQ_absq = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMQ_absq", .Text = "FEMQ absq", .Tag = FEM_Plotter.RES_Qabs}
-        Me.RBTN_Results_CPHI = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_CPHI", .Text = "CPHI"}
+        Me.TOG_FEMQ_qx = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMQ_qx", .Text = "qx", .Tag = FEM_Plotter.RES_Qx}
+        Me.TOG_FEMQ_qy = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMQ_qy", .Text = "qy", .Tag = FEM_Plotter.RES_Qy}
+        Me.TOG_FEMQ_absq = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMQ_absq", .Text = "Absolute q", .Tag = FEM_Plotter.RES_Qabs}
+        Me.RBTN_Results_CPHI = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_CPHI", .Text = "c-φ"}
         Me.DRP_FEM_sprin = New Elegant.Ui.DropDown() With {.Name = "DRP_FEM_sprin", .Text = "FEM sprin"}
         Me.PopupMenu94 = New Elegant.Ui.PopupMenu()
-        Me.TOG_FEMprin_s1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMprin_s1", .Text = "FEMprin s1"}
-        Me.TOG_FEMprin_s2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMprin_s2", .Text = "FEMprin s2"}
-        Me.TOG_FEMprin_s3 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMprin_s3", .Text = "FEMprin s3"}
-        Me.RBTM_Water_UnconfinedFlow = New Elegant.Ui.Button() With {.Name = "RBTM_Water_UnconfinedFlow", .Text = "Water UnconfinedFlow"}
+        Me.TOG_FEMprin_s1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMprin_s1", .Text = "σ1"}
+        Me.TOG_FEMprin_s2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMprin_s2", .Text = "σ2"}
+        Me.TOG_FEMprin_s3 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMprin_s3", .Text = "σ3"}
+        Me.RBTM_Water_UnconfinedFlow = New Elegant.Ui.Button() With {.Name = "RBTM_Water_UnconfinedFlow", .Text = "Unconfined Flow"}
         Me.DRP_FE_SHOW = New Elegant.Ui.DropDown() With {.Name = "DRP_FE_SHOW", .Text = "FE SHOW"}
         Me.PopupMenu95 = New Elegant.Ui.PopupMenu()
-        Me.TOG_DRAW_FE_ShowEle = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_FE_ShowEle", .Text = "DRAW FE ShowEle"}
-        Me.TOG_DRAW_FE_ShowNodes = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_FE_ShowNodes", .Text = "DRAW FE ShowNodes"}
+        Me.TOG_DRAW_FE_ShowEle = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_FE_ShowEle", .Text = "Show Elements"}
+        Me.TOG_DRAW_FE_ShowNodes = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_FE_ShowNodes", .Text = "Show Nodes"}
         Me.Separator139BCC = New Elegant.Ui.Separator() With {.Name = "Separator139BCC"}
-        Me.TOG_RT_BC_IncludeMsoilRESX = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RT_BC_IncludeMsoilRESX", .Text = "RT BC IncludeMsoilRESX"}
-        Me.TOG_FEM_normu = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_normu", .Text = "FEM normu", .Tag = FEM_Plotter.RES_abs_DU}
-        Me.BTN_SuProfileList = New Elegant.Ui.Button() With {.Name = "BTN_SuProfileList", .Text = "SuProfileList"}
-        Me.BTN_SuProfileAssign = New Elegant.Ui.Button() With {.Name = "BTN_SuProfileAssign", .Text = "SuProfileAssign"}
-        Me.BTN_STRC_IS800_2007 = New Elegant.Ui.Button() With {.Name = "BTN_STRC_IS800_2007", .Text = "STRC IS800 2007", .Tag = 18}
+        Me.TOG_RT_BC_IncludeMsoilRESX = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RT_BC_IncludeMsoilRESX", .Text = "Include Soil Moment"}
+        Me.TOG_FEM_normu = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_normu", .Text = "Normalized u", .Tag = FEM_Plotter.RES_abs_DU}
+        Me.BTN_SuProfileList = New Elegant.Ui.Button() With {.Name = "BTN_SuProfileList", .Text = "Su Profiles"}
+        Me.BTN_SuProfileAssign = New Elegant.Ui.Button() With {.Name = "BTN_SuProfileAssign", .Text = "Assign Su Profile"}
+        Me.BTN_STRC_IS800_2007 = New Elegant.Ui.Button() With {.Name = "BTN_STRC_IS800_2007", .Text = "IS 800 2007", .Tag = 18}
         Me.Separator139 = New Elegant.Ui.Separator() With {.Name = "Separator139"}
-        Me.TOG_UTL_CONTOURS_axialStrain = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UTL_CONTOURS_axialStrain", .Text = "UTL CONTOURS axialStrain", .Tag = LineResults3d.Contour_AxialStrain}
-        Me.TOG_UTL_CONTOURS_ShearStrainV = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UTL_CONTOURS_ShearStrainV", .Text = "UTL CONTOURS ShearStrainV", .Tag = LineResults3d.Contour_ShearStrainVertical}
-        Me.TOG_UTL_CONTOURS_ShearStrainH = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UTL_CONTOURS_ShearStrainH", .Text = "UTL CONTOURS ShearStrainH", .Tag = LineResults3d.Contour_ShearStrainHorizontal}
-        Me.TOG_UTL_CONTOURS_ShearStrainCOMB = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UTL_CONTOURS_ShearStrainCOMB", .Text = "UTL CONTOURS ShearStrainCOMB", .Tag = LineResults3d.Contour_ShearStrainCombined}
-        Me.BTN_DAMAGE_UTIL_ONLY = New Elegant.Ui.Button() With {.Name = "BTN_DAMAGE_UTIL_ONLY", .Text = "DAMAGE UTIL ONLY"}
-        Me.TOG_UTL_CONTOURS_DAMAGESCORE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UTL_CONTOURS_DAMAGESCORE", .Text = "UTL CONTOURS DAMAGESCORE", .Tag = LineResults3d.Contour_DamageScore}
+        Me.TOG_UTL_CONTOURS_axialStrain = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UTL_CONTOURS_axialStrain", .Text = "Axial Strain", .Tag = LineResults3d.Contour_AxialStrain}
+        Me.TOG_UTL_CONTOURS_ShearStrainV = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UTL_CONTOURS_ShearStrainV", .Text = "Vertical Shear Strain", .Tag = LineResults3d.Contour_ShearStrainVertical}
+        Me.TOG_UTL_CONTOURS_ShearStrainH = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UTL_CONTOURS_ShearStrainH", .Text = "Horizontal Shear Strain", .Tag = LineResults3d.Contour_ShearStrainHorizontal}
+        Me.TOG_UTL_CONTOURS_ShearStrainCOMB = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UTL_CONTOURS_ShearStrainCOMB", .Text = "Combined Shear Strain", .Tag = LineResults3d.Contour_ShearStrainCombined}
+        Me.BTN_DAMAGE_UTIL_ONLY = New Elegant.Ui.Button() With {.Name = "BTN_DAMAGE_UTIL_ONLY", .Text = "Utility Damage Only"}
+        Me.TOG_UTL_CONTOURS_DAMAGESCORE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UTL_CONTOURS_DAMAGESCORE", .Text = "Damage Score", .Tag = LineResults3d.Contour_DamageScore}
         Me.SPLT_UTIL_DAMAGE_CLASS = New Elegant.Ui.SplitButton() With {.Name = "SPLT_UTIL_DAMAGE_CLASS", .Text = "UTIL DAMAGE CLASS"}
         Me.PopupMenu96 = New Elegant.Ui.PopupMenu()
         Me.BTN_UTL_PROF_EDIT = New Elegant.Ui.Button() With {.Name = "BTN_UTL_PROF_EDIT", .Text = "UTL PROF EDIT"}
@@ -1530,12 +1530,12 @@ Partial Class DeepMainElegant
         Me.TOG_MoveMapRef = New Elegant.Ui.ToggleButton() With {.Name = "TOG_MoveMapRef", .Text = "MoveMapRef"}
         Me.BTN_TRASPO_BASIC_CALC = New Elegant.Ui.Button() With {.Name = "BTN_TRASPO_BASIC_CALC", .Text = "TRASPO BASIC CALC"}
         Me.Separator158 = New Elegant.Ui.Separator() With {.Name = "Separator158"}
-        Me.BTN_edit_Time_Histories = New Elegant.Ui.Button() With {.Name = "BTN_edit_Time_Histories", .Text = "edit Time Histories"}
+        Me.BTN_edit_Time_Histories = New Elegant.Ui.Button() With {.Name = "BTN_edit_Time_Histories", .Text = "Edit Time Histories"}
         Me.RibbonGroupPanel_EQ5 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel_EQ5", .Text = "Seismic FEM"}
         Me.BTN_FEM_Seismic_Mode = New Elegant.Ui.DropDown() With {.Name = "BTN_FEM_Seismic_Mode", .Text = "FEM Seismic Mode"}
         Me.PopupMenu101 = New Elegant.Ui.PopupMenu()
-        Me.BTN_FEM_SEISMIC_PSEUDOSTATIC = New Elegant.Ui.Button() With {.Name = "BTN_FEM_SEISMIC_PSEUDOSTATIC", .Text = "FEM SEISMIC PSEUDOSTATIC"}
-        Me.BTN_FEM_SEISMIC_TIMEHISTORY = New Elegant.Ui.Button() With {.Name = "BTN_FEM_SEISMIC_TIMEHISTORY", .Text = "FEM SEISMIC TIMEHISTORY"}
+        Me.BTN_FEM_SEISMIC_PSEUDOSTATIC = New Elegant.Ui.Button() With {.Name = "BTN_FEM_SEISMIC_PSEUDOSTATIC", .Text = "Pseudostatic"}
+        Me.BTN_FEM_SEISMIC_TIMEHISTORY = New Elegant.Ui.Button() With {.Name = "BTN_FEM_SEISMIC_TIMEHISTORY", .Text = "Time History"}
         Me.Ribbon_Dynamic_PostProcess = New Elegant.Ui.RibbonGroup() With {.Name = "Ribbon_Dynamic_PostProcess", .Text = "Dynamic results"}
         Me.CBX_dynamicTimestepView = New Elegant.Ui.ComboBox() With {.Name = "CBX_dynamicTimestepView"}
         Me.BTN_dynamicShowAnalysis = New Elegant.Ui.Button() With {.Name = "BTN_dynamicShowAnalysis", .Text = "dynamicShowAnalysis"}
@@ -1574,18 +1574,18 @@ Partial Class DeepMainElegant
         Me.TOG_GRAVITY_AVERAGE_BEARING_STRESS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_GRAVITY_AVERAGE_BEARING_STRESS", .Text = "GRAVITY AVERAGE BEARING STRESS"}
         Me.BTN_EXTR_STR_REGEN_WALLS = New Elegant.Ui.Button() With {.Name = "BTN_EXTR_STR_REGEN_WALLS", .Text = "EXTR STR REGEN WALLS"}
         Me.TOG_Draw_PointsOfInterest = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Draw_PointsOfInterest", .Text = "Draw PointsOfInterest"}
-        Me.RBTM_RES_D_Coulomb_DAS = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_Coulomb_DAS", .Text = "RES D Coulomb DAS"}
-        Me.RBTM_RES_D_Coulomb_DAS2 = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_Coulomb_DAS2", .Text = "RES D Coulomb DAS2"}
+        Me.RBTM_RES_D_Coulomb_DAS = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_Coulomb_DAS", .Text = "Coulomb Das"}
+        Me.RBTM_RES_D_Coulomb_DAS2 = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_Coulomb_DAS2", .Text = "Coulomb Das"}
         Me.Separator161CC = New Elegant.Ui.Separator() With {.Name = "Separator161CC"}
         Me.BTN_ConsequenceLevel = New Elegant.Ui.Button() With {.Name = "BTN_ConsequenceLevel", .Text = "ConsequenceLevel"}
-        Me.DRP_CODES_CAN = New Elegant.Ui.DropDown() With {.Name = "DRP_CODES_CAN", .Text = "CODES CAN"}
+        Me.DRP_CODES_CAN = New Elegant.Ui.DropDown() With {.Name = "DRP_CODES_CAN", .Text = "Canada"}
         Me.PopupMenu105 = New Elegant.Ui.PopupMenu()
-        Me.BTN_LC_CAN_NR24 = New Elegant.Ui.Button() With {.Name = "BTN_LC_CAN_NR24", .Text = "LC CAN NR24"}
-        Me.BTN_LC_CAN_NR24_28_CRANES = New Elegant.Ui.Button() With {.Name = "BTN_LC_CAN_NR24_28_CRANES", .Text = "LC CAN NR24 28 CRANES"}
+        Me.BTN_LC_CAN_NR24 = New Elegant.Ui.Button() With {.Name = "BTN_LC_CAN_NR24", .Text = "NR24"}
+        Me.BTN_LC_CAN_NR24_28_CRANES = New Elegant.Ui.Button() With {.Name = "BTN_LC_CAN_NR24_28_CRANES", .Text = "NR24-28 Cranes"}
         Me.Separator161 = New Elegant.Ui.Separator() With {.Name = "Separator161"}
-        Me.BTN_LC_CAN_S16_9_LOW = New Elegant.Ui.Button() With {.Name = "BTN_LC_CAN_S16_9_LOW", .Text = "LC CAN S16 9 LOW"}
-        Me.BTN_LC_CAN_S16_9_TYP = New Elegant.Ui.Button() With {.Name = "BTN_LC_CAN_S16_9_TYP", .Text = "LC CAN S16 9 TYP"}
-        Me.BTN_LC_CAN_S16_9_HIGH = New Elegant.Ui.Button() With {.Name = "BTN_LC_CAN_S16_9_HIGH", .Text = "LC CAN S16 9 HIGH"}
+        Me.BTN_LC_CAN_S16_9_LOW = New Elegant.Ui.Button() With {.Name = "BTN_LC_CAN_S16_9_LOW", .Text = "S16-9 Low"}
+        Me.BTN_LC_CAN_S16_9_TYP = New Elegant.Ui.Button() With {.Name = "BTN_LC_CAN_S16_9_TYP", .Text = "S16-9 Typical"}
+        Me.BTN_LC_CAN_S16_9_HIGH = New Elegant.Ui.Button() With {.Name = "BTN_LC_CAN_S16_9_HIGH", .Text = "S16-9 High"}
         Me.Separator162 = New Elegant.Ui.Separator() With {.Name = "Separator162"}
         Me.TXT_ViewHeight = New Elegant.Ui.NumericUpDown() With {.Name = "TXT_ViewHeight", .DecimalPlaces = 2}
         Me.RibbonGroup33STC = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup33STC", .Text = "Stone columns and BIM"}
@@ -1615,7 +1615,7 @@ Partial Class DeepMainElegant
         Me.TOG_SOURCE_POINTS_SHOW = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SOURCE_POINTS_SHOW", .Text = "SOURCE POINTS SHOW"}
         Me.BTN_SubwayOper_ShowNewResults = New Elegant.Ui.Button() With {.Name = "BTN_SubwayOper_ShowNewResults", .Text = "SubwayOper ShowNewResults"}
         Me.BTN_SourcePointsRegen = New Elegant.Ui.Button() With {.Name = "BTN_SourcePointsRegen", .Text = "SourcePointsRegen"}
-        Me.BTN_DeleteLeftWall = New Elegant.Ui.Button() With {.Name = "BTN_DeleteLeftWall", .Text = "DeleteLeftWall"}
+        Me.BTN_DeleteLeftWall = New Elegant.Ui.Button() With {.Name = "BTN_DeleteLeftWall", .Text = "Delete Left Wall"}
         Me.SPLT_BIM = New Elegant.Ui.SplitButton() With {.Name = "SPLT_BIM", .Text = "BIM"}
         Me.PopupMenu107 = New Elegant.Ui.PopupMenu()
         Me.BTN_ExportBIMfile = New Elegant.Ui.Button() With {.Name = "BTN_ExportBIMfile", .Text = "ExportBIMfile"}
@@ -1657,27 +1657,27 @@ Partial Class DeepMainElegant
         Me.TOG_MOVE_ROADS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_MOVE_ROADS", .Text = "MOVE ROADS"}
         Me.TOG_HideRoads = New Elegant.Ui.ToggleButton() With {.Name = "TOG_HideRoads", .Text = "HideRoads"}
         Me.BTN_ImportSubwayDXF = New Elegant.Ui.Button() With {.Name = "BTN_ImportSubwayDXF", .Text = "ImportSubwayDXF"}
-        Me.BTN_SCODES_BS_97_ACCIDENTAL = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_BS_97_ACCIDENTAL", .Text = "SCODES BS 97 ACCIDENTAL"}
-        Me.BTN_SCODES_GEN_BS_EC7 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_BS_EC7", .Text = "SCODES GEN BS EC7"}
-        Me.BTN_SCODES_GEN_BS_EC7_DA1_AND_ACCIDENTAL = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_BS_EC7_DA1_AND_ACCIDENTAL", .Text = "SCODES GEN BS EC7 DA1 AND ACCIDENTAL"}
+        Me.BTN_SCODES_BS_97_ACCIDENTAL = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_BS_97_ACCIDENTAL", .Text = "BS 97 Accidental"}
+        Me.BTN_SCODES_GEN_BS_EC7 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_BS_EC7", .Text = "BS EC7"}
+        Me.BTN_SCODES_GEN_BS_EC7_DA1_AND_ACCIDENTAL = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_BS_EC7_DA1_AND_ACCIDENTAL", .Text = "BS EC7 DA1 and Accidental"}
         Me.TOG_DRAW_FE_MESHZONE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_FE_MESHZONE", .Text = "DRAW FE MESHZONE"}
         Me.TOG_TUNNEL_SHOW_VOLUMELOSS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TUNNEL_SHOW_VOLUMELOSS", .Text = "TUNNEL SHOW VOLUMELOSS"}
         Me.TOG_TUNNEL_SHOW_INFLOWS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TUNNEL_SHOW_INFLOWS", .Text = "TUNNEL SHOW INFLOWS"}
-        Me.BTN_SCODES_GEN_AASHTO9TH_EXTEND = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_AASHTO9TH_EXTEND", .Text = "SCODES GEN AASHTO9TH EXTEND"}
-        Me.BTN_SCODES_PAS8610_2016 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_PAS8610_2016", .Text = "SCODES PAS8610 2016"}
-        Me.BTN_SCODES_AREAMA_2019 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_AREAMA_2019", .Text = "SCODES AREAMA 2019"}
+        Me.BTN_SCODES_GEN_AASHTO9TH_EXTEND = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_AASHTO9TH_EXTEND", .Text = "AASHTO 9th Extended"}
+        Me.BTN_SCODES_PAS8610_2016 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_PAS8610_2016", .Text = "PAS 8610 2016"}
+        Me.BTN_SCODES_AREAMA_2019 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_AREAMA_2019", .Text = "AREMA 2019"}
         Me.Separator165 = New Elegant.Ui.Separator() With {.Name = "Separator165"}
         Me.BTN_SoilStatisticalProp = New Elegant.Ui.Button() With {.Name = "BTN_SoilStatisticalProp", .Text = "SoilStatisticalProp"}
         Me.Separator166 = New Elegant.Ui.Separator() With {.Name = "Separator166"}
         Me.TOG_ANALYSIS_STATISTICAL = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ANALYSIS_STATISTICAL", .Text = "ANALYSIS STATISTICAL"}
         Me.Separator167CC = New Elegant.Ui.Separator() With {.Name = "Separator167CC"}
         Me.BTN_STAT_SETTINGS = New Elegant.Ui.Button() With {.Name = "BTN_STAT_SETTINGS", .Text = "STAT SETTINGS"}
-        Me.BTN_SCODES_ASCE7_22_LRFD = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_ASCE7_22_LRFD", .Text = "SCODES ASCE7 22 LRFD"}
+        Me.BTN_SCODES_ASCE7_22_LRFD = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_ASCE7_22_LRFD", .Text = "ASCE 7-22 LRFD"}
         Me.Separator167 = New Elegant.Ui.Separator() With {.Name = "Separator167"}
         Me.Separator168FW = New Elegant.Ui.Separator() With {.Name = "Separator168FW"}
-        Me.BTN_FloodAnalysisSettings = New Elegant.Ui.Button() With {.Name = "BTN_FloodAnalysisSettings", .Text = "FloodAnalysisSettings"}
-        Me.TOG_WAVE_ISFLOODING = New Elegant.Ui.ToggleButton() With {.Name = "TOG_WAVE_ISFLOODING", .Text = "WAVE ISFLOODING"}
-        Me.TOG_FLOW_ISFLOODING = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FLOW_ISFLOODING", .Text = "FLOW ISFLOODING"}
+        Me.BTN_FloodAnalysisSettings = New Elegant.Ui.Button() With {.Name = "BTN_FloodAnalysisSettings", .Text = "Flood Analysis Settings"}
+        Me.TOG_WAVE_ISFLOODING = New Elegant.Ui.ToggleButton() With {.Name = "TOG_WAVE_ISFLOODING", .Text = "Wave Flooding"}
+        Me.TOG_FLOW_ISFLOODING = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FLOW_ISFLOODING", .Text = "Flow Flooding"}
         Me.RGROUP_DRAW_AUTO2 = New Elegant.Ui.RibbonGroup() With {.Name = "RGROUP_DRAW_AUTO2", .Text = "Automatic surfaces"}
         Me.RibbonTabPageFEM3D = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPageFEM3D", .Text = "FEM 3D"}
         Me.RibbonGroupFEM3D_OPTS = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupFEM3D_OPTS", .Text = "Model options"}
@@ -1789,7 +1789,7 @@ Partial Class DeepMainElegant
         Me.TOG_FEM3D_HideWaterSurfaces = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_HideWaterSurfaces", .Text = "FEM3D HideWaterSurfaces"}
         Me.TOG_FEM3D_HIDE_ANCHORS3D = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_HIDE_ANCHORS3D", .Text = "FEM3D HIDE ANCHORS3D"}
         Me.TOG_FEM3D_HIDE_SLABS3D = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_HIDE_SLABS3D", .Text = "FEM3D HIDE SLABS3D"}
-        Me.BTN_SCODES_AASHTO9TH_SEPARATEWIND = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_AASHTO9TH_SEPARATEWIND", .Text = "SCODES AASHTO9TH SEPARATEWIND"}
+        Me.BTN_SCODES_AASHTO9TH_SEPARATEWIND = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_AASHTO9TH_SEPARATEWIND", .Text = "AASHTO 9th Separate Wind"}
         Me.TOG_TUNNELRES_SMOOTH = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TUNNELRES_SMOOTH", .Text = "TUNNELRES SMOOTH"}
         Me.BTN_FEM3D_ADD_STAGE = New Elegant.Ui.Button() With {.Name = "BTN_FEM3D_ADD_STAGE", .Text = "FEM3D ADD STAGE"}
         Me.BTN_FEM3D_DELETESTAGE = New Elegant.Ui.Button() With {.Name = "BTN_FEM3D_DELETESTAGE", .Text = "FEM3D DELETESTAGE"}
@@ -1837,12 +1837,12 @@ Partial Class DeepMainElegant
         Me.BTN_MoveTopAnchorRows = New Elegant.Ui.Button() With {.Name = "BTN_MoveTopAnchorRows", .Text = "MoveTopAnchorRows"}
         Me.Separator183NC = New Elegant.Ui.Separator() With {.Name = "Separator183NC"}
         Me.BTN_3D_NODES_MERGE_DELETE = New Elegant.Ui.Button() With {.Name = "BTN_3D_NODES_MERGE_DELETE", .Text = "3D NODES MERGE DELETE"}
-        Me.DRP_HK_CODES = New Elegant.Ui.DropDown() With {.Name = "DRP_HK_CODES", .Text = "HK CODES"}
+        Me.DRP_HK_CODES = New Elegant.Ui.DropDown() With {.Name = "DRP_HK_CODES", .Text = "Hong Kong"}
         Me.PopupMenu124 = New Elegant.Ui.PopupMenu()
         Me.BTN_HK_2020_GFM = New Elegant.Ui.Button() With {.Name = "BTN_HK_2020_GFM", .Text = "HK 2020 GFM"}
         Me.BTN_HK_2020_PFM = New Elegant.Ui.Button() With {.Name = "BTN_HK_2020_PFM", .Text = "HK 2020 PFM"}
         Me.Separator183PB = New Elegant.Ui.Separator() With {.Name = "Separator183PB"}
-        Me.TOG_PILE_ABUT_MODE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_PILE_ABUT_MODE", .Text = "PILE ABUT MODE"}
+        Me.TOG_PILE_ABUT_MODE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_PILE_ABUT_MODE", .Text = "Pile Abutment Mode"}
         Me.DRP_RES_WATER3D = New Elegant.Ui.DropDown() With {.Name = "DRP_RES_WATER3D", .Text = "RES WATER3D"}
         Me.PopupMenu125 = New Elegant.Ui.PopupMenu()
         Me.TOG_RESFEM3_U_PressuresSteady = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_U_PressuresSteady", .Text = "RESFEM3 U PressuresSteady", .Tag = 9}
@@ -1892,17 +1892,17 @@ Partial Class DeepMainElegant
         Me.Separator189 = New Elegant.Ui.Separator() With {.Name = "Separator189"}
         Me.TOG_GEN_DECK_BEAMS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_GEN_DECK_BEAMS", .Text = "GEN DECK BEAMS"}
         Me.TimerGettingStarted = New System.Windows.Forms.Timer()
-        Me.DRP_SCODES_CALTRANS = New Elegant.Ui.DropDown() With {.Name = "DRP_SCODES_CALTRANS", .Text = "SCODES CALTRANS"}
+        Me.DRP_SCODES_CALTRANS = New Elegant.Ui.DropDown() With {.Name = "DRP_SCODES_CALTRANS", .Text = "CALTRANS"}
         Me.PopupMenu135 = New Elegant.Ui.PopupMenu()
-        Me.BTN_SCODES_GEN_CALTRANS_12b = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_CALTRANS_12b", .Text = "SCODES GEN CALTRANS 12b"}
-        Me.BTN_SCODES_GEN_CALTRANS_12_MOD_B = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_CALTRANS_12_MOD_B", .Text = "SCODES GEN CALTRANS 12 MOD B"}
-        Me.BTN_CALTRANS_2019_8TH = New Elegant.Ui.Button() With {.Name = "BTN_CALTRANS_2019_8TH", .Text = "CALTRANS 2019 8TH"}
-        Me.BTN_CALTRANS_2019_8TH_ABUTMENTS = New Elegant.Ui.Button() With {.Name = "BTN_CALTRANS_2019_8TH_ABUTMENTS", .Text = "CALTRANS 2019 8TH ABUTMENTS"}
+        Me.BTN_SCODES_GEN_CALTRANS_12b = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_CALTRANS_12b", .Text = "CALTRANS 12b"}
+        Me.BTN_SCODES_GEN_CALTRANS_12_MOD_B = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_CALTRANS_12_MOD_B", .Text = "CALTRANS 12 Mod B"}
+        Me.BTN_CALTRANS_2019_8TH = New Elegant.Ui.Button() With {.Name = "BTN_CALTRANS_2019_8TH", .Text = "CALTRANS 2019 8th"}
+        Me.BTN_CALTRANS_2019_8TH_ABUTMENTS = New Elegant.Ui.Button() With {.Name = "BTN_CALTRANS_2019_8TH_ABUTMENTS", .Text = "CALTRANS 2019 8th Abutments"}
         Me.Separator190 = New Elegant.Ui.Separator() With {.Name = "Separator190"}
-        Me.TOG_UseAxialFSgeotechForOpt = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UseAxialFSgeotechForOpt", .Text = "UseAxialFSgeotechForOpt"}
-        Me.TOG_FS_HYD_WalLEmbed = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FS_HYD_WalLEmbed", .Text = "FS HYD WalLEmbed"}
-        Me.BTN_FS_ROT_ADVANCED = New Elegant.Ui.Button() With {.Name = "BTN_FS_ROT_ADVANCED", .Text = "FS ROT ADVANCED"}
-        Me.BTN_INCL_PASS_FITTED_FROM_OTHER_DS = New Elegant.Ui.Button() With {.Name = "BTN_INCL_PASS_FITTED_FROM_OTHER_DS", .Text = "INCL PASS FITTED FROM OTHER DS"}
+        Me.TOG_UseAxialFSgeotechForOpt = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UseAxialFSgeotechForOpt", .Text = "Use Axial Geotechnical FS"}
+        Me.TOG_FS_HYD_WalLEmbed = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FS_HYD_WalLEmbed", .Text = "Hydraulic FS Wall Embedment"}
+        Me.BTN_FS_ROT_ADVANCED = New Elegant.Ui.Button() With {.Name = "BTN_FS_ROT_ADVANCED", .Text = "Rotation FS Options"}
+        Me.BTN_INCL_PASS_FITTED_FROM_OTHER_DS = New Elegant.Ui.Button() With {.Name = "BTN_INCL_PASS_FITTED_FROM_OTHER_DS", .Text = "Include Passive from Other Section"}
         Me.TimerMutliThread = New System.Windows.Forms.Timer()
         Me.PopupMenu136 = New Elegant.Ui.PopupMenu()
         Me.DRP_CAP_PLAN_REACT = New Elegant.Ui.DropDown() With {.Name = "DRP_CAP_PLAN_REACT", .Text = "CAP PLAN REACT"}
@@ -1916,7 +1916,7 @@ Partial Class DeepMainElegant
         Me.TOG_ShowPileXDirection = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ShowPileXDirection", .Text = "ShowPileXDirection"}
         Me.TOG_CAP_PILE_R_Z = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CAP_PILE_R_Z", .Text = "CAP PILE R Z", .Tag = 6}
         Me.BTN_EditStrutPressLevels3D = New Elegant.Ui.Button() With {.Name = "BTN_EditStrutPressLevels3D", .Text = "EditStrutPressLevels3D"}
-        Me.BTN_WIZ_BREAKWATER = New Elegant.Ui.Button() With {.Name = "BTN_WIZ_BREAKWATER", .Text = "WIZ BREAKWATER"}
+        Me.BTN_WIZ_BREAKWATER = New Elegant.Ui.Button() With {.Name = "BTN_WIZ_BREAKWATER", .Text = "Breakwater Wizard"}
         Me.BTN_ImportBoringsAI = New Elegant.Ui.Button() With {.Name = "BTN_ImportBoringsAI", .Text = "ImportBoringsAI"}
         Me.ButtonGroupBEFStability = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroupBEFStability"}
         Me.SeparatorAnalysis = New Elegant.Ui.Separator() With {.Name = "SeparatorAnalysis"}
@@ -1924,57 +1924,57 @@ Partial Class DeepMainElegant
         Me.DropDown1 = New Elegant.Ui.DropDown() With {.Name = "DropDown1", .Text = "Save As"}
         Me.ApplicationMenuRightPanePopupMenu1 = New Elegant.Ui.ApplicationMenuRightPanePopupMenu()
         Me.ButtonSaveAs_ = New Elegant.Ui.Button() With {.Name = "ButtonSaveAs_", .Text = "Save As"}
-        Me.SaveAsVersion2007_ = New Elegant.Ui.Button() With {.Name = "SaveAsVersion2007_", .Text = "SaveAsVersion2007"}
-        Me.SaveAsVersion2006_ = New Elegant.Ui.Button() With {.Name = "SaveAsVersion2006_", .Text = "SaveAsVersion2006"}
+        Me.SaveAsVersion2007_ = New Elegant.Ui.Button() With {.Name = "SaveAsVersion2007_", .Text = "Save As Version 2007"}
+        Me.SaveAsVersion2006_ = New Elegant.Ui.Button() With {.Name = "SaveAsVersion2006_", .Text = "Save As Version 2006"}
         Me.ScreenTip1 = New Elegant.Ui.ScreenTip()
         Me.RibbonGroup2 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup2", .Text = "More results"}
-        Me.BTN_ShowTransparent = New Elegant.Ui.ToggleButton() With {.Name = "BTN_ShowTransparent", .Text = "ShowTransparent"}
-        Me.RBTN_SCODES_EDIT = New Elegant.Ui.SplitButton() With {.Name = "RBTN_SCODES_EDIT", .Text = "SCODES EDIT"}
+        Me.BTN_ShowTransparent = New Elegant.Ui.ToggleButton() With {.Name = "BTN_ShowTransparent", .Text = "Show Transparent"}
+        Me.RBTN_SCODES_EDIT = New Elegant.Ui.SplitButton() With {.Name = "RBTN_SCODES_EDIT", .Text = "Edit Soil Codes"}
         Me.Panel3 = New Elegant.Ui.Panel() With {.Name = "Panel3"}
         Me.Panel5 = New Elegant.Ui.Panel() With {.Name = "Panel5"}
-        Me.RBTN_Results_GlobalEnv = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_GlobalEnv", .Text = "GlobalEnv"}
-        Me.RBTN_Results_STR = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_STR", .Text = "STR"}
-        Me.RBTN_Results_WaterNet = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_WaterNet", .Text = "WaterNet"}
-        Me.RBTN_Results_Wlineload = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Wlineload", .Text = "Wlineload"}
+        Me.RBTN_Results_GlobalEnv = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_GlobalEnv", .Text = "Global Envelope"}
+        Me.RBTN_Results_STR = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_STR", .Text = "Structural"}
+        Me.RBTN_Results_WaterNet = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_WaterNet", .Text = "Water Net"}
+        Me.RBTN_Results_Wlineload = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Wlineload", .Text = "Wall Line Loads"}
         Me.SectionImages = New System.Windows.Forms.ImageList()
         Me.RibbonGroupDiagrams = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupDiagrams", .Text = "Diagrams"}
-        Me.MNU_DIS_M_Gradient = New Elegant.Ui.Button() With {.Name = "MNU_DIS_M_Gradient", .Text = "DIS M Gradient"}
+        Me.MNU_DIS_M_Gradient = New Elegant.Ui.Button() With {.Name = "MNU_DIS_M_Gradient", .Text = "Gradient"}
         Me.Panel9 = New System.Windows.Forms.Panel() With {.Name = "Panel9", .Location = New System.Drawing.Point(3, 3)}
         Me.Separator13 = New Elegant.Ui.Separator() With {.Name = "Separator13"}
         Me.Separator14 = New Elegant.Ui.Separator() With {.Name = "Separator14"}
-        Me.RBTM_CONC_ITA2000_ULT = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_ITA2000_ULT", .Text = "CONC ITA2000 ULT"}
-        Me.RBTM_CONC_ITA2000_ALL = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_ITA2000_ALL", .Text = "CONC ITA2000 ALL"}
+        Me.RBTM_CONC_ITA2000_ULT = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_ITA2000_ULT", .Text = "Italian 2000 Ultimate"}
+        Me.RBTM_CONC_ITA2000_ALL = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_ITA2000_ALL", .Text = "Italian 2000 Allowable"}
         Me.RibbonGroup3 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup3", .Text = "Ratios"}
-        Me.TOG_RAT_COMB = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RAT_COMB", .Text = "RAT COMB"}
-        Me.TOG_RAT_Moment = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RAT_Moment", .Text = "RAT Moment"}
-        Me.TOG_RAT_Shear = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RAT_Shear", .Text = "RAT Shear"}
+        Me.TOG_RAT_COMB = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RAT_COMB", .Text = "Combined Ratio"}
+        Me.TOG_RAT_Moment = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RAT_Moment", .Text = "Moment Ratio"}
+        Me.TOG_RAT_Shear = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RAT_Shear", .Text = "Shear Ratio"}
         Me.ContextMenuExtenderProvider1 = New Elegant.Ui.ContextMenuExtenderProvider()
         Me.PopupMenu30 = New Elegant.Ui.PopupMenu()
-        Me.BTN_REP_Options = New Elegant.Ui.Button() With {.Name = "BTN_REP_Options", .Text = "REP Options"}
-        Me.BTN_REP_PrintSummary = New Elegant.Ui.Button() With {.Name = "BTN_REP_PrintSummary", .Text = "REP PrintSummary"}
+        Me.BTN_REP_Options = New Elegant.Ui.Button() With {.Name = "BTN_REP_Options", .Text = "Report Options"}
+        Me.BTN_REP_PrintSummary = New Elegant.Ui.Button() With {.Name = "BTN_REP_PrintSummary", .Text = "Print Summary"}
         Me.SPLT_Settlements = New Elegant.Ui.SplitButton() With {.Name = "SPLT_Settlements", .Text = "Settlements"}
         Me.PopupMenu55 = New Elegant.Ui.PopupMenu()
         Me.BTN_PerformBatchTestingWithSave = New Elegant.Ui.Button() With {.Name = "BTN_PerformBatchTestingWithSave", .Text = "PerformBatchTestingWithSave"}
         Me.BTN_BatchForm = New Elegant.Ui.Button() With {.Name = "BTN_BatchForm", .Text = "BatchForm"}
-        Me.TOG_Zoom1to1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Zoom1to1", .Text = "Zoom1to1"}
-        Me.TOG_SLP_ANAL_BISHOP = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLP_ANAL_BISHOP", .Text = "SLP ANAL BISHOP"}
+        Me.TOG_Zoom1to1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Zoom1to1", .Text = "Zoom 1:1"}
+        Me.TOG_SLP_ANAL_BISHOP = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLP_ANAL_BISHOP", .Text = "Bishop"}
         Me.Separator67 = New Elegant.Ui.Separator() With {.Name = "Separator67"}
         Me.Separator68 = New Elegant.Ui.Separator() With {.Name = "Separator68"}
-        Me.BTN_STRC_EUR_ALLOW = New Elegant.Ui.Button() With {.Name = "BTN_STRC_EUR_ALLOW", .Text = "STRC EUR ALLOW", .Tag = 5}
-        Me.BTN_SCODES_GEN_EUR_DA1 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_EUR_DA1", .Text = "SCODES GEN EUR DA1"}
+        Me.BTN_STRC_EUR_ALLOW = New Elegant.Ui.Button() With {.Name = "BTN_STRC_EUR_ALLOW", .Text = "European Allowable", .Tag = 5}
+        Me.BTN_SCODES_GEN_EUR_DA1 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_EUR_DA1", .Text = "EC7 DA1"}
         Me.Separator69 = New Elegant.Ui.Separator() With {.Name = "Separator69"}
         Me.Separator70 = New Elegant.Ui.Separator() With {.Name = "Separator70"}
         Me.RibbonGroup_PileSettings = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_PileSettings", .Text = "Piles and nails"}
-        Me.BTN_PileSettings = New Elegant.Ui.Button() With {.Name = "BTN_PileSettings", .Text = "PileSettings"}
+        Me.BTN_PileSettings = New Elegant.Ui.Button() With {.Name = "BTN_PileSettings", .Text = "Pile Settings"}
         Me.Separator72 = New Elegant.Ui.Separator() With {.Name = "Separator72"}
-        Me.LAB_SoilNailTestQskin = New Elegant.Ui.Label() With {.Name = "LAB_SoilNailTestQskin", .Text = "SoilNailTestQskin"}
+        Me.LAB_SoilNailTestQskin = New Elegant.Ui.Label() With {.Name = "LAB_SoilNailTestQskin", .Text = "Soil nails"}
         Me.ButtonGroupSlopeNailsQ = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroupSlopeNailsQ"}
         Me.Panel10 = New Elegant.Ui.Panel() With {.Name = "Panel10"}
         Me.Group_UserGraphs = New Elegant.Ui.RibbonGroup() With {.Name = "Group_UserGraphs", .Text = "User graphs"}
-        Me.BTN_UserGraphs = New Elegant.Ui.Button() With {.Name = "BTN_UserGraphs", .Text = "UserGraphs"}
+        Me.BTN_UserGraphs = New Elegant.Ui.Button() With {.Name = "BTN_UserGraphs", .Text = "User Graphs"}
         Me.RBTM_STR_Standard_3 = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_3", .Text = "UB System"}
         Me.Separator73 = New Elegant.Ui.Separator() With {.Name = "Separator73"}
-        Me.TOG_SLP_RadiiWallBottom = New Elegant.Ui.Button() With {.Name = "TOG_SLP_RadiiWallBottom", .Text = "SLP RadiiWallBottom"}
+        Me.TOG_SLP_RadiiWallBottom = New Elegant.Ui.Button() With {.Name = "TOG_SLP_RadiiWallBottom", .Text = "Radii to Wall Bottom"}
         Me.RibbonGroup27 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup27", .Text = "Support options"}
         Me.DRP_Supports = New Elegant.Ui.DropDown() With {.Name = "DRP_Supports", .Text = "Supports"}
         Me.PopupMenu56 = New Elegant.Ui.PopupMenu()
@@ -1985,23 +1985,23 @@ Partial Class DeepMainElegant
         Me.TOG_PILERES_LOCAL_REACT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_PILERES_LOCAL_REACT", .Text = "PILERES LOCAL REACT"}
         Me.Separator191 = New Elegant.Ui.Separator() With {.Name = "Separator191"}
         Me.Separator192 = New Elegant.Ui.Separator() With {.Name = "Separator192"}
-        Me.DRP_SCODES_USACE = New Elegant.Ui.DropDown() With {.Name = "DRP_SCODES_USACE", .Text = "SCODES USACE"}
+        Me.DRP_SCODES_USACE = New Elegant.Ui.DropDown() With {.Name = "DRP_SCODES_USACE", .Text = "USACE"}
         Me.PopupMenu138 = New Elegant.Ui.PopupMenu()
-        Me.BTN_SCODE_USACE_EM1110_2_2104_TableE1 = New Elegant.Ui.Button() With {.Name = "BTN_SCODE_USACE_EM1110_2_2104_TableE1", .Text = "SCODE USACE EM1110 2 2104 TableE1"}
-        Me.BTN_SCODE_USACE_EM1110_2_2104_TableE2 = New Elegant.Ui.Button() With {.Name = "BTN_SCODE_USACE_EM1110_2_2104_TableE2", .Text = "SCODE USACE EM1110 2 2104 TableE2"}
-        Me.BTN_SCODE_USACE_EM1110_2_2104_TableE3 = New Elegant.Ui.Button() With {.Name = "BTN_SCODE_USACE_EM1110_2_2104_TableE3", .Text = "SCODE USACE EM1110 2 2104 TableE3"}
+        Me.BTN_SCODE_USACE_EM1110_2_2104_TableE1 = New Elegant.Ui.Button() With {.Name = "BTN_SCODE_USACE_EM1110_2_2104_TableE1", .Text = "EM 1110-2-2104 Table E1"}
+        Me.BTN_SCODE_USACE_EM1110_2_2104_TableE2 = New Elegant.Ui.Button() With {.Name = "BTN_SCODE_USACE_EM1110_2_2104_TableE2", .Text = "EM 1110-2-2104 Table E2"}
+        Me.BTN_SCODE_USACE_EM1110_2_2104_TableE3 = New Elegant.Ui.Button() With {.Name = "BTN_SCODE_USACE_EM1110_2_2104_TableE3", .Text = "EM 1110-2-2104 Table E3"}
         Me.SPLT_AI_CHAT = New Elegant.Ui.SplitButton() With {.Name = "SPLT_AI_CHAT", .Text = "AI CHAT"}
         Me.PopupMenu139 = New Elegant.Ui.PopupMenu()
         Me.TOG_AI_CHAT_DO_NOT_START = New Elegant.Ui.ToggleButton() With {.Name = "TOG_AI_CHAT_DO_NOT_START", .Text = "AI CHAT DO NOT START"}
         Me.BTN_START_WIZ = New Elegant.Ui.Button() With {.Name = "BTN_START_WIZ", .Text = "START WIZ"}
         Me.BTN_AI_GenerateProblemCases = New Elegant.Ui.Button() With {.Name = "BTN_AI_GenerateProblemCases", .Text = "AI GenerateProblemCases"}
         Me.Separator193 = New Elegant.Ui.Separator() With {.Name = "Separator193"}
-        Me.SPLT_CN_LoadCombs = New Elegant.Ui.SplitButton() With {.Name = "SPLT_CN_LoadCombs", .Text = "CN LoadCombs"}
+        Me.SPLT_CN_LoadCombs = New Elegant.Ui.SplitButton() With {.Name = "SPLT_CN_LoadCombs", .Text = "China"}
         Me.PopupMenu140 = New Elegant.Ui.PopupMenu()
-        Me.BTN_SCODES_GEN_CN3_2 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_CN3_2", .Text = "SCODES GEN CN3 2"}
-        Me.BTN_SCODES_GEN_CN2_2 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_CN2_2", .Text = "SCODES GEN CN2 2"}
-        Me.BTN_SCODES_GEN_CN1_2 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_CN1_2", .Text = "SCODES GEN CN1 2"}
-        Me.BTN_SCODES_SWEDEN_EC7_1997 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_SWEDEN_EC7_1997", .Text = "SCODES SWEDEN EC7 1997"}
+        Me.BTN_SCODES_GEN_CN3_2 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_CN3_2", .Text = "China Grade 3"}
+        Me.BTN_SCODES_GEN_CN2_2 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_CN2_2", .Text = "China Grade 2"}
+        Me.BTN_SCODES_GEN_CN1_2 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_CN1_2", .Text = "China Grade 1"}
+        Me.BTN_SCODES_SWEDEN_EC7_1997 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_SWEDEN_EC7_1997", .Text = "Sweden EC7 1997"}
         Me.SPLT_CALIBRATION_AI = New Elegant.Ui.SplitButton() With {.Name = "SPLT_CALIBRATION_AI", .Text = "CALIBRATION AI"}
         Me.PopupMenu141 = New Elegant.Ui.PopupMenu()
         Me.BTN_CalibrationAnalysis = New Elegant.Ui.Button() With {.Name = "BTN_CalibrationAnalysis", .Text = "CalibrationAnalysis"}
@@ -2011,44 +2011,44 @@ Partial Class DeepMainElegant
         Me.RibbonGroup34W = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup34W", .Text = "Reports"}
         Me.BTN_Workshops = New Elegant.Ui.Button() With {.Name = "BTN_Workshops", .Text = "Workshops"}
         Me.Separator194_UNSAT = New Elegant.Ui.Separator() With {.Name = "Separator194_UNSAT"}
-        Me.BTN_UnsatOptions = New Elegant.Ui.Button() With {.Name = "BTN_UnsatOptions", .Text = "UnsatOptions"}
+        Me.BTN_UnsatOptions = New Elegant.Ui.Button() With {.Name = "BTN_UnsatOptions", .Text = "Unsaturated Options"}
         Me.Separator194T = New Elegant.Ui.Separator() With {.Name = "Separator194T"}
-        Me.BTN_TransientParameters = New Elegant.Ui.Button() With {.Name = "BTN_TransientParameters", .Text = "TransientParameters"}
+        Me.BTN_TransientParameters = New Elegant.Ui.Button() With {.Name = "BTN_TransientParameters", .Text = "Transient Parameters"}
         Me.BTN_FEM_3D_Prestress = New Elegant.Ui.Button() With {.Name = "BTN_FEM_3D_Prestress", .Text = "FEM 3D Prestress"}
-        Me.BTN_REP_Print_Current = New Elegant.Ui.Button() With {.Name = "BTN_REP_Print_Current", .Text = "REP Print Current"}
-        Me.BTN_REP_Print_AllDS = New Elegant.Ui.Button() With {.Name = "BTN_REP_Print_AllDS", .Text = "REP Print AllDS"}
-        Me.BTN_REP_Print_DSreportALL = New Elegant.Ui.Button() With {.Name = "BTN_REP_Print_DSreportALL", .Text = "REP Print DSreportALL"}
-        Me.BTN_REP_Print_DSreport = New Elegant.Ui.Button() With {.Name = "BTN_REP_Print_DSreport", .Text = "REP Print DSreport"}
-        Me.BTN_REP_Print_QuickSummary = New Elegant.Ui.Button() With {.Name = "BTN_REP_Print_QuickSummary", .Text = "REP Print QuickSummary"}
-        Me.BTN_REP_FullOptions = New Elegant.Ui.Button() With {.Name = "BTN_REP_FullOptions", .Text = "REP FullOptions"}
+        Me.BTN_REP_Print_Current = New Elegant.Ui.Button() With {.Name = "BTN_REP_Print_Current", .Text = "Print Current"}
+        Me.BTN_REP_Print_AllDS = New Elegant.Ui.Button() With {.Name = "BTN_REP_Print_AllDS", .Text = "Print All Sections"}
+        Me.BTN_REP_Print_DSreportALL = New Elegant.Ui.Button() With {.Name = "BTN_REP_Print_DSreportALL", .Text = "All Section Reports"}
+        Me.BTN_REP_Print_DSreport = New Elegant.Ui.Button() With {.Name = "BTN_REP_Print_DSreport", .Text = "Section Report"}
+        Me.BTN_REP_Print_QuickSummary = New Elegant.Ui.Button() With {.Name = "BTN_REP_Print_QuickSummary", .Text = "Quick Summary"}
+        Me.BTN_REP_FullOptions = New Elegant.Ui.Button() With {.Name = "BTN_REP_FullOptions", .Text = "Full Options"}
         Me.Separator15 = New Elegant.Ui.Separator() With {.Name = "Separator15"}
         Me.MNU_Sections_AddAsNew = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "MNU_Sections_AddAsNew", .Text = "Sections AddAsNew"}
-        Me.RBTM_EQ_WoodManual = New Elegant.Ui.ToggleButton() With {.Name = "RBTM_EQ_WoodManual", .Text = "EQ WoodManual"}
+        Me.RBTM_EQ_WoodManual = New Elegant.Ui.ToggleButton() With {.Name = "RBTM_EQ_WoodManual", .Text = "Wood Manual"}
         Me.Separator16 = New Elegant.Ui.Separator() With {.Name = "Separator16"}
-        Me.RBTM_EQ_Mononobe = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_Mononobe", .Text = "EQ Mononobe"}
+        Me.RBTM_EQ_Mononobe = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_Mononobe", .Text = "Mononobe-Okabe"}
         Me.Separator17 = New Elegant.Ui.Separator() With {.Name = "Separator17"}
         Me.Separator18 = New Elegant.Ui.Separator() With {.Name = "Separator18"}
         Me.Separator19 = New Elegant.Ui.Separator() With {.Name = "Separator19"}
-        Me.RBTM_EQ_Rigid = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_Rigid", .Text = "EQ Rigid"}
+        Me.RBTM_EQ_Rigid = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_Rigid", .Text = "Rigid"}
         Me.RibbonGroup4 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup4", .Text = "Load combinations"}
-        Me.SPLT_LoadComb = New Elegant.Ui.SplitButton() With {.Name = "SPLT_LoadComb", .Text = "LoadComb"}
+        Me.SPLT_LoadComb = New Elegant.Ui.SplitButton() With {.Name = "SPLT_LoadComb", .Text = "Load Combinations"}
         Me.PANEL_LoadComb = New Elegant.Ui.Panel() With {.Name = "PANEL_LoadComb"}
-        Me.CHK_UseLC = New Elegant.Ui.CheckBox() With {.Name = "CHK_UseLC", .Text = "UseLC"}
+        Me.CHK_UseLC = New Elegant.Ui.CheckBox() With {.Name = "CHK_UseLC", .Text = "Use Load Combinations"}
         Me.CBX_LoadCombs = New Elegant.Ui.ComboBox() With {.Name = "CBX_LoadCombs"}
         Me.Label3 = New Elegant.Ui.Label() With {.Name = "Label3", .Text = "Combination"}
         Me.PopupMenu31 = New Elegant.Ui.PopupMenu()
-        Me.BTN_ShowLoadCombinations = New Elegant.Ui.Button() With {.Name = "BTN_ShowLoadCombinations", .Text = "ShowLoadCombinations"}
+        Me.BTN_ShowLoadCombinations = New Elegant.Ui.Button() With {.Name = "BTN_ShowLoadCombinations", .Text = "Show Load Combinations"}
         Me.Separator23 = New Elegant.Ui.Separator() With {.Name = "Separator23"}
-        Me.BTN_GenerateLCpermutations = New Elegant.Ui.Button() With {.Name = "BTN_GenerateLCpermutations", .Text = "GenerateLCpermutations"}
+        Me.BTN_GenerateLCpermutations = New Elegant.Ui.Button() With {.Name = "BTN_GenerateLCpermutations", .Text = "Generate Permutations"}
         Me.Separator24 = New Elegant.Ui.Separator() With {.Name = "Separator24"}
-        Me.BTN_GenerateAllDS = New Elegant.Ui.Button() With {.Name = "BTN_GenerateAllDS", .Text = "GenerateAllDS"}
+        Me.BTN_GenerateAllDS = New Elegant.Ui.Button() With {.Name = "BTN_GenerateAllDS", .Text = "Generate All Sections"}
         Me.PopupMenu32 = New Elegant.Ui.PopupMenu()
-        Me.BTN_STRC_US_ALLOW = New Elegant.Ui.Button() With {.Name = "BTN_STRC_US_ALLOW", .Text = "STRC US ALLOW", .Tag = 1}
-        Me.BTN_STRC_US_LRFD = New Elegant.Ui.Button() With {.Name = "BTN_STRC_US_LRFD", .Text = "STRC US LRFD", .Tag = 2}
-        Me.BTN_STRC_EUR = New Elegant.Ui.Button() With {.Name = "BTN_STRC_EUR", .Text = "STRC EUR", .Tag = 0}
+        Me.BTN_STRC_US_ALLOW = New Elegant.Ui.Button() With {.Name = "BTN_STRC_US_ALLOW", .Text = "US Allowable", .Tag = 1}
+        Me.BTN_STRC_US_LRFD = New Elegant.Ui.Button() With {.Name = "BTN_STRC_US_LRFD", .Text = "US LRFD", .Tag = 2}
+        Me.BTN_STRC_EUR = New Elegant.Ui.Button() With {.Name = "BTN_STRC_EUR", .Text = "European", .Tag = 0}
         Me.Separator25 = New Elegant.Ui.Separator() With {.Name = "Separator25"}
         Me.Separator26 = New Elegant.Ui.Separator() With {.Name = "Separator26"}
-        Me.BTN_CodeAdvanced = New Elegant.Ui.Button() With {.Name = "BTN_CodeAdvanced", .Text = "CodeAdvanced"}
+        Me.BTN_CodeAdvanced = New Elegant.Ui.Button() With {.Name = "BTN_CodeAdvanced", .Text = "Advanced"}
         Me.RibbonTabPage14 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage14", .Text = "Structural design"}
         Me.RibbonGroup5 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup5", .Text = "Capacity checks"}
         Me.CHK_Use_Custom_FS_TBGEO = New Elegant.Ui.CheckBox() With {.Name = "CHK_Use_Custom_FS_TBGEO", .Text = "Use Custom FS TBGEO"}
@@ -2059,7 +2059,7 @@ Partial Class DeepMainElegant
         Me.TOG_ConsiderServiceConc = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ConsiderServiceConc", .Text = "ConsiderServiceConc"}
         Me.RBTN_Results_Axial = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Axial", .Text = "Axial"}
         Me.RBTN_Results_iHYD = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_iHYD", .Text = "iHYD"}
-        Me.BTN_STRC_ITA = New Elegant.Ui.Button() With {.Name = "BTN_STRC_ITA", .Text = "STRC ITA", .Tag = 3}
+        Me.BTN_STRC_ITA = New Elegant.Ui.Button() With {.Name = "BTN_STRC_ITA", .Text = "Italian", .Tag = 3}
         Me.Separator28 = New Elegant.Ui.Separator() With {.Name = "Separator28"}
         Me.TOG_CodesShowIndividual = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CodesShowIndividual", .Text = "CodesShowIndividual"}
         Me.TOG_RESFEM_SOIL_DTOTAL = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_DTOTAL", .Text = "RESFEM SOIL DTOTAL", .Tag = 15}
@@ -2068,17 +2068,17 @@ Partial Class DeepMainElegant
         Me.TOG_RESFEM3D_SOIL_LOADANGLE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3D_SOIL_LOADANGLE", .Text = "RESFEM3D SOIL LOADANGLE", .Tag = 17}
         Me.TOG_RESFEM3_SHELL_COMB_S = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_COMB_S", .Text = "RESFEM3 SHELL COMB S", .Tag = 14}
         Me.TOG_RESFEM3_SHELL_uxy = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3_SHELL_uxy", .Text = "RESFEM3 SHELL uxy", .Tag = 15}
-        Me.TOG_FEMprin_FAILRAT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMprin_FAILRAT", .Text = "FEMprin FAILRAT", .Tag = FEM_Plotter.Res_failureRatio}
-        Me.TOG_FEMprin_LoadAngle = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMprin_LoadAngle", .Text = "FEMprin LoadAngle", .Tag = FEM_Plotter.RES_lodeAngle}
+        Me.TOG_FEMprin_FAILRAT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMprin_FAILRAT", .Text = "Failure Ratio", .Tag = FEM_Plotter.Res_failureRatio}
+        Me.TOG_FEMprin_LoadAngle = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMprin_LoadAngle", .Text = "Load Angle", .Tag = FEM_Plotter.RES_lodeAngle}
         Me.Separator187 = New Elegant.Ui.Separator() With {.Name = "Separator187"}
         Me.SPLT_EC7_2023 = New Elegant.Ui.SplitButton() With {.Name = "SPLT_EC7_2023", .Text = "EC7 2023"}
         Me.PopupMenu129 = New Elegant.Ui.PopupMenu()
-        Me.BTN_SCODES_EC7_23_CC1 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_EC7_23_CC1", .Text = "SCODES EC7 23 CC1"}
-        Me.BTN_SCODES_EC7_23_CC2 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_EC7_23_CC2", .Text = "SCODES EC7 23 CC2"}
-        Me.BTN_SCODES_EC7_23_CC3 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_EC7_23_CC3", .Text = "SCODES EC7 23 CC3"}
-        Me.BTN_HEELBLOCKS = New Elegant.Ui.Button() With {.Name = "BTN_HEELBLOCKS", .Text = "HEELBLOCKS"}
+        Me.BTN_SCODES_EC7_23_CC1 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_EC7_23_CC1", .Text = "EC7 2023 CC1"}
+        Me.BTN_SCODES_EC7_23_CC2 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_EC7_23_CC2", .Text = "EC7 2023 CC2"}
+        Me.BTN_SCODES_EC7_23_CC3 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_EC7_23_CC3", .Text = "EC7 2023 CC3"}
+        Me.BTN_HEELBLOCKS = New Elegant.Ui.Button() With {.Name = "BTN_HEELBLOCKS", .Text = "Heel Blocks"}
         Me.TOG_FEM3D_HIDE_SOILZONES = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM3D_HIDE_SOILZONES", .Text = "FEM3D HIDE SOILZONES"}
-        Me.TOG_DRAW_Utility2D = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_Utility2D", .Text = "DRAW Utility2D"}
+        Me.TOG_DRAW_Utility2D = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_Utility2D", .Text = "Draw 2D Utilities"}
         Me.DRP_HYDFRAC_RES = New Elegant.Ui.DropDown() With {.Name = "DRP_HYDFRAC_RES", .Text = "HYDFRAC RES"}
         Me.PopupMenu130 = New Elegant.Ui.PopupMenu()
         Me.TOG_HDD_RES_Pmax = New Elegant.Ui.ToggleButton() With {.Name = "TOG_HDD_RES_Pmax", .Text = "HDD RES Pmax"}
@@ -2110,41 +2110,41 @@ Partial Class DeepMainElegant
         Me.CopySectionToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "CopySectionToolStripMenuItem", .Text = "CopySection"}
         Me.PasteSectionToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "PasteSectionToolStripMenuItem", .Text = "PasteSection"}
         Me.Transparent_HScrollBar1 = New Elegant.Ui.VerticalScrollBar() With {.Name = "Transparent_HScrollBar1"}
-        Me.btnAddTieback3 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddTieback3", .Text = "AddTieback3"}
-        Me.btnAddRaker2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddRaker2", .Text = "AddRaker2"}
-        Me.btnAddSlab2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddSlab2", .Text = "AddSlab2"}
-        Me.btnAddFixed2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddFixed2", .Text = "AddFixed2"}
-        Me.btnAddSpring2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddSpring2", .Text = "AddSpring2"}
-        Me.btnAddWalerSupport2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddWalerSupport2", .Text = "AddWalerSupport2"}
-        Me.btnAddHeelblock2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddHeelblock2", .Text = "AddHeelblock2"}
-        Me.btnAddStrut3 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddStrut3", .Text = "AddStrut3"}
-        Me.btnAddStripSurcharge2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddStripSurcharge2", .Text = "AddStripSurcharge2"}
-        Me.btnAddSurfaceLineLoad = New Elegant.Ui.ToggleButton() With {.Name = "btnAddSurfaceLineLoad", .Text = "AddSurfaceLineLoad"}
-        Me.RBTN_ShowDiagrams = New Elegant.Ui.Button() With {.Name = "RBTN_ShowDiagrams", .Text = "ShowDiagrams"}
+        Me.btnAddTieback3 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddTieback3", .Text = "Add Tieback"}
+        Me.btnAddRaker2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddRaker2", .Text = "Add Raker"}
+        Me.btnAddSlab2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddSlab2", .Text = "Add Slab"}
+        Me.btnAddFixed2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddFixed2", .Text = "Add Fixed"}
+        Me.btnAddSpring2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddSpring2", .Text = "Add Spring"}
+        Me.btnAddWalerSupport2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddWalerSupport2", .Text = "Add Waler Support"}
+        Me.btnAddHeelblock2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddHeelblock2", .Text = "Add Heel Block"}
+        Me.btnAddStrut3 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddStrut3", .Text = "Add Strut"}
+        Me.btnAddStripSurcharge2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddStripSurcharge2", .Text = "Add Strip Surcharge"}
+        Me.btnAddSurfaceLineLoad = New Elegant.Ui.ToggleButton() With {.Name = "btnAddSurfaceLineLoad", .Text = "Add Surface Line Load"}
+        Me.RBTN_ShowDiagrams = New Elegant.Ui.Button() With {.Name = "RBTN_ShowDiagrams", .Text = "Show Diagrams"}
         Me.TOG_Clough = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Clough", .Text = "Clough"}
-        Me.TOG_CloughUseMod = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CloughUseMod", .Text = "CloughUseMod"}
-        Me.RBTM_Water_Transient = New Elegant.Ui.Button() With {.Name = "RBTM_Water_Transient", .Text = "Water Transient"}
+        Me.TOG_CloughUseMod = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CloughUseMod", .Text = "Clough Modified"}
+        Me.RBTM_Water_Transient = New Elegant.Ui.Button() With {.Name = "RBTM_Water_Transient", .Text = "Transient"}
         Me.RTXT_EQ_Ax = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_EQ_Ax", .LabelText = "Ax (g)", .TextEditorWidth = 70, .Size = New System.Drawing.Size(115, 20), .DecimalPlaces = 3}
         Me.RTXT_EQ_Az = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_EQ_Az", .LabelText = "Az (g)", .TextEditorWidth = 70, .Size = New System.Drawing.Size(115, 20), .DecimalPlaces = 3}
-        Me.TOG_Settle_Calc = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Settle_Calc", .Text = "Settle Calc"}
+        Me.TOG_Settle_Calc = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Settle_Calc", .Text = "Settlement Calc"}
         Me.RibbonDrop_Drive = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_Drive", .Text = "Drive", .Tag = "Drive: "}
         Me.RibbonDrop_Resist = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_Resist", .Text = "Resist", .Tag = "Resist: "}
         Me.RibbonDrop_AnalysisType = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_AnalysisType", .Text = "AnalysisType", .Tag = "AnalysisType: "}
-        Me.LABEL_SOILCODE = New Elegant.Ui.Label() With {.Name = "LABEL_SOILCODE", .Text = "EL SOILCODE", .Tag = "EL SOILCODE: "}
-        Me.RBTN_DriveFluidPressures = New Elegant.Ui.Button() With {.Name = "RBTN_DriveFluidPressures", .Text = "DriveFluidPressures"}
+        Me.LABEL_SOILCODE = New Elegant.Ui.Label() With {.Name = "LABEL_SOILCODE", .Text = "Soil code", .Tag = "Soil code: "}
+        Me.RBTN_DriveFluidPressures = New Elegant.Ui.Button() With {.Name = "RBTN_DriveFluidPressures", .Text = "Fluid Pressures"}
         Me.TXT_Tieback_FS_STR = New Elegant.Ui.TextBox() With {.Name = "TXT_Tieback_FS_STR"}
-        Me.btnDrawWalerBeam2 = New Elegant.Ui.ToggleButton() With {.Name = "btnDrawWalerBeam2", .Text = "DrawWalerBeam2"}
-        Me.CHK_SoilNailTestQskin = New Elegant.Ui.CheckBox() With {.Name = "CHK_SoilNailTestQskin", .Text = "SoilNailTestQskin"}
+        Me.btnDrawWalerBeam2 = New Elegant.Ui.ToggleButton() With {.Name = "btnDrawWalerBeam2", .Text = "Add Waler Beam"}
+        Me.CHK_SoilNailTestQskin = New Elegant.Ui.CheckBox() With {.Name = "CHK_SoilNailTestQskin", .Text = "Skin Friction from Tests"}
         Me.CHK_CalculateGEOaxial = New Elegant.Ui.CheckBox() With {.Name = "CHK_CalculateGEOaxial", .Text = "CalculateGEOaxial"}
-        Me.TOG_ShowGlobalAxes = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ShowGlobalAxes", .Text = "ShowGlobalAxes"}
+        Me.TOG_ShowGlobalAxes = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ShowGlobalAxes", .Text = "Show Global Axes"}
         Me.TOG_RES_AI_SHOW_DX_PREDICT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RES_AI_SHOW_DX_PREDICT", .Text = "RES AI SHOW DX PREDICT"}
         Me.TOG_IGNORE_SUP_ELEMENTS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_IGNORE_SUP_ELEMENTS", .Text = "IGNORE SUP ELEMENTS"}
-        Me.TOG_DrawBasementWall = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawBasementWall", .Text = "DrawBasementWall"}
+        Me.TOG_DrawBasementWall = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawBasementWall", .Text = "Draw Basement Wall"}
         Me.TOG_SupportElements = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SupportElements", .Text = "SupportElements"}
         Me.TOG_GEN_AI_AllDesignSections = New Elegant.Ui.ToggleButton() With {.Name = "TOG_GEN_AI_AllDesignSections", .Text = "GEN AI AllDesignSections"}
         Me.TOG_GEN_AI_CalculateDS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_GEN_AI_CalculateDS", .Text = "GEN AI CalculateDS"}
-        Me.TOG_UsePlasticModulusSheetPiles = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UsePlasticModulusSheetPiles", .Text = "UsePlasticModulusSheetPiles"}
-        Me.TOG_NoWalls = New Elegant.Ui.ToggleButton() With {.Name = "TOG_NoWalls", .Text = "NoWalls"}
+        Me.TOG_UsePlasticModulusSheetPiles = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UsePlasticModulusSheetPiles", .Text = "Plastic Modulus for Sheet Piles"}
+        Me.TOG_NoWalls = New Elegant.Ui.ToggleButton() With {.Name = "TOG_NoWalls", .Text = "No Walls"}
         Me.TOG_BIM_ExportGroundSurfaceAsSLAB = New Elegant.Ui.ToggleButton() With {.Name = "TOG_BIM_ExportGroundSurfaceAsSLAB", .Text = "BIM ExportGroundSurfaceAsSLAB"}
         Me.SPLT_Reports = New Elegant.Ui.SplitButton() With {.Name = "SPLT_Reports", .Text = "Reports"}
         Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.Ribbon1, Me._PanelMain})
