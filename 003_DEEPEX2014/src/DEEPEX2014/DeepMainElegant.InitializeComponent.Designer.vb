@@ -105,7 +105,7 @@ Partial Class DeepMainElegant
         Me.RTXT_Wall2_D = New Elegant.Ui.TextBox() With {.Name = "RTXT_Wall2_D"}
         Me.RibbonDrop_SupportModel = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_SupportModel", .Text = "Support Model", .Tag = "Support Model: "}
         Me.RibbonDropDown_Cantilever = New Elegant.Ui.DropDown() With {.Name = "RibbonDropDown_Cantilever", .Text = "Cantilever", .Tag = "Cantilever: "}
-        Me.RBTN_StageMethods = New Elegant.Ui.Button() With {.Name = "RBTN_StageMethods", .Text = "StageMethods"}
+        Me.RBTN_StageMethods = New Elegant.Ui.Button() With {.Name = "RBTN_StageMethods", .Text = "Stage Methods"}
         Me.RibbonGroup_Results_Stability = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_Results_Stability", .Text = "Stability"}
         Me.RBTN_Results_WallFS = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_WallFS", .Text = "Wall FS"}
         Me.RBTN_Results_Global = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Global", .Text = "Global"}
@@ -126,10 +126,10 @@ Partial Class DeepMainElegant
         Me.RibbonGroup_Results_SoilMass = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_Results_SoilMass", .Text = "Soil mass"}
         Me.RBTN_Results_Ucontours = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Ucontours", .Text = "Ucontours"}
         Me.RBTN_Results_Whead = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Whead", .Text = "Whead"}
-        Me.RBTN_Results_WaterGrid = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_WaterGrid", .Text = "WaterGrid"}
-        Me.RBTN_Results_UpliftFS = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_UpliftFS", .Text = "UpliftFS"}
-        Me.RBTN_Results_SVTcontours = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_SVTcontours", .Text = "SVTcontours"}
-        Me.RBTN_Results_SveContours = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_SveContours", .Text = "SveContours"}
+        Me.RBTN_Results_WaterGrid = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_WaterGrid", .Text = "Water Grid"}
+        Me.RBTN_Results_UpliftFS = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_UpliftFS", .Text = "Uplift FS"}
+        Me.RBTN_Results_SVTcontours = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_SVTcontours", .Text = "Total Vertical Stress Contours"}
+        Me.RBTN_Results_SveContours = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_SveContours", .Text = "Effective Vertical Stress Contours"}
         Me.RibbonGroup38 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup38", .Text = "Envelope"}
         Me.RBTN_Results_ShowMinMax = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_ShowMinMax", .Text = "Show Min Max"}
         Me.RBTN_Results_Envelope = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Envelope", .Text = "Envelope"}
@@ -149,7 +149,7 @@ Partial Class DeepMainElegant
         Me.RibbonGroup_Paratie_Zcut = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_Paratie_Zcut", .Text = "Cut-off depth"}
         Me.RibbonGroup_Conventional_Basal = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_Conventional_Basal", .Text = "Basal stability"}
         Me.RibbonGroup53 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup53", .Text = "Wall friction angles"}
-        Me.CHK_UseZcut = New Elegant.Ui.CheckBox() With {.Name = "CHK_UseZcut", .Text = "UseZcut"}
+        Me.CHK_UseZcut = New Elegant.Ui.CheckBox() With {.Name = "CHK_UseZcut", .Text = "Use Z Cut"}
         Me.TXT_Zcut = New Elegant.Ui.TextBox() With {.Name = "TXT_Zcut"}
         Me.RibbonGroup54 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup54", .Text = "Design sections"}
         Me.RibbonGroup55 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup55", .Text = "FEM"}
@@ -158,16 +158,16 @@ Partial Class DeepMainElegant
         Me.RibbonGroup58 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup58", .Text = "Schedule"}
         Me.RibbonGroup59 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup59", .Text = "Drilling (HDD)"}
         Me.RibbonGroup60 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup60", .Text = "Structural codes"}
-        Me.RibbonDrop_SteelCode_Allow = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_SteelCode_Allow", .Text = "Steel", .Tag = "Steel: "}
+        Me.RibbonDrop_SteelCode_Allow = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_SteelCode_Allow", .Text = "Steel Design", .Tag = "Steel Design: "}
         Me.RDROP_STR_Standard = New Elegant.Ui.DropDown() With {.Name = "RDROP_STR_Standard", .Text = "Sizes", .Tag = "Sizes: "}
-        Me.RBTN_CONC_Code = New Elegant.Ui.DropDown() With {.Name = "RBTN_CONC_Code", .Text = "Concrete", .Tag = "Concrete: "}
+        Me.RBTN_CONC_Code = New Elegant.Ui.DropDown() With {.Name = "RBTN_CONC_Code", .Text = "Concrete Design", .Tag = "Concrete Design: "}
         Me.CHK_Use_WallFS = New Elegant.Ui.CheckBox() With {.Name = "CHK_Use_WallFS", .Text = "Use Wall FS"}
         Me.CHK_IncludeAxial = New Elegant.Ui.CheckBox() With {.Name = "CHK_IncludeAxial", .Text = "Include Axial"}
         Me.RTXT_Wall_STR_FS = New Elegant.Ui.TextBox() With {.Name = "RTXT_Wall_STR_FS", .LabelText = "Wall FS", .TextEditorWidth = 50, .Size = New System.Drawing.Size(105, 20)}
         Me.RBTN_OptimizeOptions = New Elegant.Ui.Button() With {.Name = "RBTN_OptimizeOptions", .Text = "OptimizeOptions"}
         Me.CHK_Optimize_Supports = New Elegant.Ui.CheckBox() With {.Name = "CHK_Optimize_Supports", .Text = "Optimize Supports"}
         Me.CHK_Optimize_Wall = New Elegant.Ui.CheckBox() With {.Name = "CHK_Optimize_Wall", .Text = "Optimize Wall"}
-        Me.CHK_Toe_AutoDesign = New Elegant.Ui.CheckBox() With {.Name = "CHK_Toe_AutoDesign", .Text = "Toe AutoDesign"}
+        Me.CHK_Toe_AutoDesign = New Elegant.Ui.CheckBox() With {.Name = "CHK_Toe_AutoDesign", .Text = "Toe Auto Design"}
         Me.TXT_ToeMinFS = New Elegant.Ui.TextBox() With {.Name = "TXT_ToeMinFS"}
         Me.RTXT_TOE_DL = New Elegant.Ui.TextBox() With {.Name = "RTXT_TOE_DL"}
         Me.RibbonGroup61 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup61", .Text = "Grid and snap"}
@@ -217,25 +217,25 @@ Partial Class DeepMainElegant
         Me._PanelMain = New System.Windows.Forms.Panel() With {.Name = "_PanelMain", .Dock = System.Windows.Forms.DockStyle.Fill}
         Me.SplitContainerMain = New System.Windows.Forms.SplitContainer() With {.Name = "SplitContainerMain", .Dock = System.Windows.Forms.DockStyle.Fill}
         Me.ToolStrip1 = New System.Windows.Forms.ToolStrip() With {.Name = "ToolStrip1"}
-        Me.Tool_select = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_select", .Text = "select"}
+        Me.Tool_select = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_select", .Text = "Select"}
         Me.Tool_Erase = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Erase", .Text = "Erase"}
         Me.Tool_Split = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Split", .Text = "Split"}
         Me.Tool_Tieback = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Tieback", .Text = "Tieback"}
         Me.Tool_Strut = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Strut", .Text = "Strut"}
         Me.Tool_Raker = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Raker", .Text = "Raker"}
         Me.Tool_Slab = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Slab", .Text = "Slab"}
-        Me.Tool_FixedSupport = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_FixedSupport", .Text = "FixedSupport"}
+        Me.Tool_FixedSupport = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_FixedSupport", .Text = "Fixed Support"}
         Me.Tool_Spring = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Spring", .Text = "Spring"}
         Me.Tool_Surcharge = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Surcharge", .Text = "Surcharge"}
-        Me.Tool_PointLoad = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_PointLoad", .Text = "PointLoad"}
-        Me.Tool_AddWallSurcharge = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_AddWallSurcharge", .Text = "AddWallSurcharge"}
-        Me.Tool_AddWallLineLoad = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_AddWallLineLoad", .Text = "AddWallLineLoad"}
-        Me.Tool_DrawLine = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_DrawLine", .Text = "DrawLine"}
+        Me.Tool_PointLoad = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_PointLoad", .Text = "Surface Line Load"}
+        Me.Tool_AddWallSurcharge = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_AddWallSurcharge", .Text = "Wall Surcharge"}
+        Me.Tool_AddWallLineLoad = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_AddWallLineLoad", .Text = "Wall Line Load"}
+        Me.Tool_DrawLine = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_DrawLine", .Text = "Prescribed Load"}
         Me.Tool_Footing = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Footing", .Text = "Footing"}
-        Me.Tool_AddBldg = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_AddBldg", .Text = "AddBldg"}
+        Me.Tool_AddBldg = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_AddBldg", .Text = "Building"}
         Me.Tool_Excavate = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Excavate", .Text = "Excavate"}
         Me.Tool_Backfill = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Backfill", .Text = "Backfill"}
-        Me.Tool_AutoDesign = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_AutoDesign", .Text = "AutoDesign"}
+        Me.Tool_AutoDesign = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_AutoDesign", .Text = "Auto Design"}
         Me.TREE_ALL = New System.Windows.Forms.TreeView() With {.Name = "TREE_ALL", .Dock = System.Windows.Forms.DockStyle.Fill}
         ' The project tree's folders, addressed by position in Update_GenTree (ModMain): roots 0-9 and their fixed sub-folders.
         Me.TREE_ALL.Nodes.AddRange(New System.Windows.Forms.TreeNode() {
@@ -287,10 +287,10 @@ Partial Class DeepMainElegant
         Me.SaveFileDialog1 = New System.Windows.Forms.SaveFileDialog()
         Me.IMGL_DrawParatie = New System.Windows.Forms.ImageList()
         Me.CNTM_Sections = New System.Windows.Forms.ContextMenuStrip() With {.Name = "CNTM_Sections"}
-        Me.MNU_Sections_Edit = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "MNU_Sections_Edit", .Text = "Sections Edit"}
-        Me.MNU_Section_Add = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "MNU_Section_Add", .Text = "Section Add"}
-        Me.MNU_Section_DEL = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "MNU_Section_DEL", .Text = "Section DEL"}
-        Me.MNU_Section_VIEW = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "MNU_Section_VIEW", .Text = "Section VIEW"}
+        Me.MNU_Sections_Edit = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "MNU_Sections_Edit", .Text = "Edit Section"}
+        Me.MNU_Section_Add = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "MNU_Section_Add", .Text = "Add Section"}
+        Me.MNU_Section_DEL = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "MNU_Section_DEL", .Text = "Delete Section"}
+        Me.MNU_Section_VIEW = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "MNU_Section_VIEW", .Text = "View Section"}
         Me.IMGL_InfoParatie = New System.Windows.Forms.ImageList()
         Me.ToolTip1 = New System.Windows.Forms.ToolTip()
         Me.PrintDialog1 = New System.Windows.Forms.PrintDialog()
@@ -342,8 +342,8 @@ Partial Class DeepMainElegant
         Me.RBTM_Drive_TwoStep = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_TwoStep", .Text = "Two Step"}
         Me.RBTM_Drive_User = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_User", .Text = "User"}
         Me.PopupMenu13 = New Elegant.Ui.PopupMenu()
-        Me.RBTM_SupportMode_Normal = New Elegant.Ui.Button() With {.Name = "RBTM_SupportMode_Normal", .Text = "SupportMode Normal"}
-        Me.RBTM_SupportMode_Trib = New Elegant.Ui.Button() With {.Name = "RBTM_SupportMode_Trib", .Text = "SupportMode Trib"}
+        Me.RBTM_SupportMode_Normal = New Elegant.Ui.Button() With {.Name = "RBTM_SupportMode_Normal", .Text = "Normal"}
+        Me.RBTM_SupportMode_Trib = New Elegant.Ui.Button() With {.Name = "RBTM_SupportMode_Trib", .Text = "Tributary"}
         Me.PopupMenu14 = New Elegant.Ui.PopupMenu()
         Me.RBTM_CANT_Free = New Elegant.Ui.Button() With {.Name = "RBTM_CANT_Free", .Text = "CANT Free"}
         Me.RBTM_CANT_Fixed = New Elegant.Ui.Button() With {.Name = "RBTM_CANT_Fixed", .Text = "CANT Fixed"}
@@ -370,17 +370,17 @@ Partial Class DeepMainElegant
         Me.RBTM_Change_EraseStageAll = New Elegant.Ui.Button() With {.Name = "RBTM_Change_EraseStageAll", .Text = "Erase Stage Changes"}
         Me.RBTM_Change_EraseAll = New Elegant.Ui.Button() With {.Name = "RBTM_Change_EraseAll", .Text = "Erase All Changes"}
         Me.PopupMenu20 = New Elegant.Ui.PopupMenu()
-        Me.RBTM_ALL_EC3_2007 = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_EC3_2007", .Text = "EC3 2007"}
-        Me.RBTM_ALL_ASD9 = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_ASD9", .Text = "ASD 9th"}
-        Me.RBTM_ALL_LRFD13th = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_LRFD13th", .Text = "LRFD 13th"}
-        Me.RBTM_ALL_Italian_UNI = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_Italian_UNI", .Text = "Italian UNI"}
-        Me.RBTM_ALL_BS_Steel = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_BS_Steel", .Text = "BS Steel"}
+        Me.RBTM_ALL_EC3_2007 = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_EC3_2007", .Text = "Eurocode 3, 2005"}
+        Me.RBTM_ALL_ASD9 = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_ASD9", .Text = "AISC ASD 9th (USA)"}
+        Me.RBTM_ALL_LRFD13th = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_LRFD13th", .Text = "LRFD 13th (USA)"}
+        Me.RBTM_ALL_Italian_UNI = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_Italian_UNI", .Text = "EC3 2005 (gM0=1.10)"}
+        Me.RBTM_ALL_BS_Steel = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_BS_Steel", .Text = "EC3 2005 (gM0=1.05)"}
         Me.RBTM_ALL_Other = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_Other", .Text = "ALL Other", .Visible = False}
         Me.PopupMenu21 = New Elegant.Ui.PopupMenu()
-        Me.RBTM_CONC_E207 = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_E207", .Text = "E207"}
-        Me.RBTM_CONC_ACI2008 = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_ACI2008", .Text = "ACI 2008"}
-        Me.RBTM_CONC_EC2_1993 = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_EC2_1993", .Text = "EC2 1993"}
-        Me.RBTM_CONC_ACI2002 = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_ACI2002", .Text = "ACI 2002"}
+        Me.RBTM_CONC_E207 = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_E207", .Text = "Eurocode 2, 2005"}
+        Me.RBTM_CONC_ACI2008 = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_ACI2008", .Text = "ACI 318, 2008 (US)"}
+        Me.RBTM_CONC_EC2_1993 = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_EC2_1993", .Text = "Eurocode 2, 1993"}
+        Me.RBTM_CONC_ACI2002 = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_ACI2002", .Text = "ACI 318, 2002 (US)"}
         Me.listMeasurementUnits = New Elegant.Ui.ComboBox() With {.Name = "listMeasurementUnits"}
         Me.listMeasurementUnits.Items.AddRange(New Object() {"English Units (kips, ft, inches)", "Metric Units (kN, m, cm)", "Metric Units (N, m, mm)", "Engineering Metric Units (Tons, m, cm)", "Engineering Metric Units (kgf, m, cm)", "Consistent SI (kN, m, m)"})
         Me.listLanguages = New Elegant.Ui.ComboBox() With {.Name = "listLanguages"}
@@ -396,15 +396,15 @@ Partial Class DeepMainElegant
 
     Private Sub InitializeComponentPart2()
         Me.RBTM_Surface_RightSlope = New Elegant.Ui.Button() With {.Name = "RBTM_Surface_RightSlope", .Text = "Right Slope"}
-        Me.RBTM_ALLother_EC3_1993 = New Elegant.Ui.Button() With {.Name = "RBTM_ALLother_EC3_1993", .Text = "EC3 1993"}
-        Me.RBTM_ALLother_LRFD2nd = New Elegant.Ui.Button() With {.Name = "RBTM_ALLother_LRFD2nd", .Text = "LRFD 2nd"}
-        Me.RBTM_ALLother_LRFD2000 = New Elegant.Ui.Button() With {.Name = "RBTM_ALLother_LRFD2000", .Text = "LRFD 2000"}
-        Me.RBTM_ALLother_AASHTO_ASD = New Elegant.Ui.Button() With {.Name = "RBTM_ALLother_AASHTO_ASD", .Text = "AASHTO ASD"}
-        Me.RBTM_ALLother_AASHTO_ULT00 = New Elegant.Ui.Button() With {.Name = "RBTM_ALLother_AASHTO_ULT00", .Text = "AASHTO Ultimate"}
+        Me.RBTM_ALLother_EC3_1993 = New Elegant.Ui.Button() With {.Name = "RBTM_ALLother_EC3_1993", .Text = "EC3-1993"}
+        Me.RBTM_ALLother_LRFD2nd = New Elegant.Ui.Button() With {.Name = "RBTM_ALLother_LRFD2nd", .Text = "LRFD 2nd, 2003"}
+        Me.RBTM_ALLother_LRFD2000 = New Elegant.Ui.Button() With {.Name = "RBTM_ALLother_LRFD2000", .Text = "LRFD 1st, 2000"}
+        Me.RBTM_ALLother_AASHTO_ASD = New Elegant.Ui.Button() With {.Name = "RBTM_ALLother_AASHTO_ASD", .Text = "AASHTO ASD, 2000"}
+        Me.RBTM_ALLother_AASHTO_ULT00 = New Elegant.Ui.Button() With {.Name = "RBTM_ALLother_AASHTO_ULT00", .Text = "AASHTO Strength, 2000"}
         Me.Separator12 = New Elegant.Ui.Separator() With {.Name = "Separator12"}
         Me.CHK_UseWall = New System.Windows.Forms.CheckedListBox() With {.Name = "CHK_UseWall", .Location = New System.Drawing.Point(3, 29)}
         Me.PopupMenu23 = New Elegant.Ui.PopupMenu()
-        Me.RTB_Base = New Elegant.Ui.Button() With {.Name = "RTB_Base", .Text = "Base"}
+        Me.RTB_Base = New Elegant.Ui.Button() With {.Name = "RTB_Base", .Text = "Default"}
         Me.RTB_AutoItalian = New Elegant.Ui.Button() With {.Name = "RTB_AutoItalian", .Text = "Auto Italian"}
         Me.RTB_AutoCanadian = New Elegant.Ui.Button() With {.Name = "RTB_AutoCanadian", .Text = "Auto Canadian"}
         Me.RTB_AutoToRock = New Elegant.Ui.Button() With {.Name = "RTB_AutoToRock", .Text = "Auto to Rock"}
@@ -466,10 +466,10 @@ Partial Class DeepMainElegant
         Me.LabelOptimizeWallEmb = New Elegant.Ui.Label() With {.Name = "LabelOptimizeWallEmb", .Text = "LabelOptimizeWallEmb"}
         Me.Separator29 = New Elegant.Ui.Separator() With {.Name = "Separator29"}
         Me.TOG_DisplayRatiosAsDiagrams = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DisplayRatiosAsDiagrams", .Text = "Ratios as Diagrams"}
-        Me.RBTM_ALL_NTC_2008 = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_NTC_2008", .Text = "NTC 2008"}
+        Me.RBTM_ALL_NTC_2008 = New Elegant.Ui.Button() With {.Name = "RBTM_ALL_NTC_2008", .Text = "EC3 NTC 2008 (Italy)"}
         Me.Separator30 = New Elegant.Ui.Separator() With {.Name = "Separator30"}
         Me.Separator31 = New Elegant.Ui.Separator() With {.Name = "Separator31"}
-        Me.RBTM_CONC_NTC2008 = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_NTC2008", .Text = "NTC 2008"}
+        Me.RBTM_CONC_NTC2008 = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_NTC2008", .Text = "NTC 2008 (ITA)"}
         Me.Separator32 = New Elegant.Ui.Separator() With {.Name = "Separator32"}
         Me.autosaveTimer = New System.Windows.Forms.Timer()
         Me.RBTM_EQ_PAR_Auto = New Elegant.Ui.Button() With {.Name = "RBTM_EQ_PAR_Auto", .Text = "Auto", .Tag = -1}
@@ -485,7 +485,7 @@ Partial Class DeepMainElegant
         Me.Separator34 = New Elegant.Ui.Separator() With {.Name = "Separator34"}
         Me.BTN_HighSeismicCriteria = New Elegant.Ui.ToggleButton() With {.Name = "BTN_HighSeismicCriteria", .Text = "High Seismic Criteria"}
         Me.RGROUP_PARATIE_FS = New Elegant.Ui.RibbonGroup() With {.Name = "RGROUP_PARATIE_FS", .Text = "Safety factors"}
-        Me.CHK_UseParatieConventionalFS = New Elegant.Ui.CheckBox() With {.Name = "CHK_UseParatieConventionalFS", .Text = "UseParatieConventionalFS"}
+        Me.CHK_UseParatieConventionalFS = New Elegant.Ui.CheckBox() With {.Name = "CHK_UseParatieConventionalFS", .Text = "Use Conventional FS"}
         Me.BTN_recentFiles = New Elegant.Ui.DropDown() With {.Name = "BTN_recentFiles", .Text = "Recent Files"}
         Me.RecentFilesPopup = New Elegant.Ui.ApplicationMenuRightPanePopupMenu()
         Me.BTN_OpenHelpManual = New Elegant.Ui.Button() With {.Name = "BTN_OpenHelpManual", .Text = "Help Manual"}
@@ -493,7 +493,7 @@ Partial Class DeepMainElegant
         Me.Button2 = New Elegant.Ui.Button() With {.Name = "Button2", .Text = "About"}
         Me.Button3 = New Elegant.Ui.Button() With {.Name = "Button3", .Text = "System Info", .Tag = "1"}
         Me.GROUP_Cracking = New Elegant.Ui.RibbonGroup() With {.Name = "GROUP_Cracking", .Text = "Cracking"}
-        Me.CHK_UseLongTerm = New Elegant.Ui.CheckBox() With {.Name = "CHK_UseLongTerm", .Text = "UseLongTerm"}
+        Me.CHK_UseLongTerm = New Elegant.Ui.CheckBox() With {.Name = "CHK_UseLongTerm", .Text = "Use Long Term"}
         Me.TXT_CrackLongTerm = New Elegant.Ui.TextBox() With {.Name = "TXT_CrackLongTerm"}
         Me.TXT_CrackShortTerm = New Elegant.Ui.TextBox() With {.Name = "TXT_CrackShortTerm"}
         Me.TimerCav = New System.Windows.Forms.Timer()
@@ -516,8 +516,8 @@ Partial Class DeepMainElegant
         Me.BTN_OpenTheoryMan = New Elegant.Ui.Button() With {.Name = "BTN_OpenTheoryMan", .Text = "Theory Manual"}
         Me.RibbonTabPageOptimize = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPageOptimize", .Text = "Optimize"}
         Me.RibbonGroup17 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup17", .Text = "Support design"}
-        Me.BTN_DES_Support = New Elegant.Ui.ToggleButton() With {.Name = "BTN_DES_Support", .Text = "DES Support"}
-        Me.Tool_DES_Support = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_DES_Support", .Text = "DES Support"}
+        Me.BTN_DES_Support = New Elegant.Ui.ToggleButton() With {.Name = "BTN_DES_Support", .Text = "Design Support"}
+        Me.Tool_DES_Support = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_DES_Support", .Text = "Design Support"}
         Me.RibbonGroup18 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup18", .Text = "Redesign"}
         Me.BTN_Redesign_Options = New Elegant.Ui.Button() With {.Name = "BTN_Redesign_Options", .Text = "Redesign Options"}
         Me.BTN_WedgeOptions = New Elegant.Ui.Button() With {.Name = "BTN_WedgeOptions", .Text = "WedgeOptions"}
@@ -604,16 +604,16 @@ Partial Class DeepMainElegant
         Me.Separator46 = New Elegant.Ui.Separator() With {.Name = "Separator46"}
         Me.BTN_SoilNails_External = New Elegant.Ui.Button() With {.Name = "BTN_SoilNails_External", .Text = "External Nail Stability"}
         Me.BTN_SoilNails_Internal = New Elegant.Ui.Button() With {.Name = "BTN_SoilNails_Internal", .Text = "Internal Nail Stability"}
-        Me.BTN_TableSoilNails = New Elegant.Ui.SplitButton() With {.Name = "BTN_TableSoilNails", .Text = "TableSoilNails"}
+        Me.BTN_TableSoilNails = New Elegant.Ui.SplitButton() With {.Name = "BTN_TableSoilNails", .Text = "Soil Nails Table"}
         Me.Separator47 = New Elegant.Ui.Separator() With {.Name = "Separator47"}
-        Me.BTN_RepositionNails = New Elegant.Ui.Button() With {.Name = "BTN_RepositionNails", .Text = "RepositionNails"}
-        Me.btnAddNail = New Elegant.Ui.ToggleButton() With {.Name = "btnAddNail", .Text = "AddNail"}
-        Me.btnAddNailGroup = New Elegant.Ui.ToggleButton() With {.Name = "btnAddNailGroup", .Text = "AddNailGroup"}
+        Me.BTN_RepositionNails = New Elegant.Ui.Button() With {.Name = "BTN_RepositionNails", .Text = "Reposition Nails"}
+        Me.btnAddNail = New Elegant.Ui.ToggleButton() With {.Name = "btnAddNail", .Text = "Add Nail"}
+        Me.btnAddNailGroup = New Elegant.Ui.ToggleButton() With {.Name = "btnAddNailGroup", .Text = "Add Nail Group"}
         Me.Separator48 = New Elegant.Ui.Separator() With {.Name = "Separator48"}
-        Me.BTN_NailsActivate = New Elegant.Ui.Button() With {.Name = "BTN_NailsActivate", .Text = "NailsActivate", .Tag = True}
-        Me.BTN_NailsDeactivate = New Elegant.Ui.Button() With {.Name = "BTN_NailsDeactivate", .Text = "NailsDeactivate", .Tag = False}
+        Me.BTN_NailsActivate = New Elegant.Ui.Button() With {.Name = "BTN_NailsActivate", .Text = "Activate Nails", .Tag = True}
+        Me.BTN_NailsDeactivate = New Elegant.Ui.Button() With {.Name = "BTN_NailsDeactivate", .Text = "Deactivate Nails", .Tag = False}
         Me.Separator49 = New Elegant.Ui.Separator() With {.Name = "Separator49"}
-        Me.BTN_NailsErase = New Elegant.Ui.Button() With {.Name = "BTN_NailsErase", .Text = "NailsErase"}
+        Me.BTN_NailsErase = New Elegant.Ui.Button() With {.Name = "BTN_NailsErase", .Text = "Erase Nails"}
         Me.RibbonGroup22 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup22", .Text = "Import"}
         Me.BTN_ImportDXF = New Elegant.Ui.SplitButton() With {.Name = "BTN_ImportDXF", .Text = "Import DXF"}
         Me.BTN_CPT = New Elegant.Ui.SplitButton() With {.Name = "BTN_CPT", .Text = "CPT"}
@@ -631,7 +631,7 @@ Partial Class DeepMainElegant
         Me.SPL_AdvancedNLoptions = New Elegant.Ui.SplitButton() With {.Name = "SPL_AdvancedNLoptions", .Text = "Advanced Options"}
         Me.PopupMenu43 = New Elegant.Ui.PopupMenu()
         Me.TOG_AdjustKoWithFR = New Elegant.Ui.ToggleButton() With {.Name = "TOG_AdjustKoWithFR", .Text = "Adjust Ko with Friction"}
-        Me.TOG_UseActualKaKPinParatie = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UseActualKaKPinParatie", .Text = "UseActualKaKPinParatie"}
+        Me.TOG_UseActualKaKPinParatie = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UseActualKaKPinParatie", .Text = "Use Actual Ka Kp"}
         Me.Separator51 = New Elegant.Ui.Separator() With {.Name = "Separator51"}
         Me.TOG_AllowSlaveTension = New Elegant.Ui.ToggleButton() With {.Name = "TOG_AllowSlaveTension", .Text = "Allow Slave Tension"}
         Me.Ribbon_SlopeCalculate = New Elegant.Ui.RibbonGroup() With {.Name = "Ribbon_SlopeCalculate", .Text = "Calculate slope"}
@@ -647,9 +647,9 @@ Partial Class DeepMainElegant
         Me.TOG_UseWaterLiner = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UseWaterLiner", .Text = "Use Water Liner"}
         Me.BTN_IntegrityCheck = New Elegant.Ui.Button() With {.Name = "BTN_IntegrityCheck", .Text = "Integrity Check"}
         Me.Separator55 = New Elegant.Ui.Separator() With {.Name = "Separator55"}
-        Me.TOG_FR_OnClays1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FR_OnClays1", .Text = "Flow on Clays, Wall 1"}
+        Me.TOG_FR_OnClays1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FR_OnClays1", .Text = "Clay Reinforcement Interaction, Wall 1"}
         Me.Separator56 = New Elegant.Ui.Separator() With {.Name = "Separator56"}
-        Me.TOG_FR_OnClays2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FR_OnClays2", .Text = "Flow on Clays, Wall 2"}
+        Me.TOG_FR_OnClays2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FR_OnClays2", .Text = "Clay Reinforcement Interaction, Wall 2"}
         Me.DROP_CF_Table = New Elegant.Ui.DropDown() With {.Name = "DROP_CF_Table", .Text = "Soil Table"}
         Me.PopupMenu4 = New Elegant.Ui.PopupMenu()
         Me.TOG_CF_TAB_0 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CF_TAB_0", .Text = "Table Top Left", .Tag = 0}
@@ -670,7 +670,7 @@ Partial Class DeepMainElegant
         Me.Separator61 = New Elegant.Ui.Separator() With {.Name = "Separator61"}
         Me.BTN_SCODES_GEN_AASHTO2010 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_AASHTO2010", .Text = "AASHTO 2010"}
         Me.Separator62 = New Elegant.Ui.Separator() With {.Name = "Separator62"}
-        Me.BTN_STRC_US_AASHTO = New Elegant.Ui.Button() With {.Name = "BTN_STRC_US_AASHTO", .Text = "US AASHTO", .Tag = 4}
+        Me.BTN_STRC_US_AASHTO = New Elegant.Ui.Button() With {.Name = "BTN_STRC_US_AASHTO", .Text = "US AASHTO Settings", .Tag = 4}
         Me.Separator_SlopeType = New Elegant.Ui.Separator() With {.Name = "Separator_SlopeType"}
         Me.TOG_SLOPE_CHAR_0 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_0", .Text = "General", .Tag = 0}
         Me.TOG_SLOPE_CHAR_1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_1", .Text = "Excavation", .Tag = 1}
@@ -688,7 +688,7 @@ Partial Class DeepMainElegant
         Me.ColumnHeader4 = New System.Windows.Forms.ColumnHeader() With {.Name = "ColumnHeader4"}
         Me.RibbonGroup24 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup24", .Text = "Slurry trench"}
         Me.SPLT_Trench = New Elegant.Ui.SplitButton() With {.Name = "SPLT_Trench", .Text = "Trench"}
-        Me.BTN_AnalyzeTrench = New Elegant.Ui.Button() With {.Name = "BTN_AnalyzeTrench", .Text = "AnalyzeTrench"}
+        Me.BTN_AnalyzeTrench = New Elegant.Ui.Button() With {.Name = "BTN_AnalyzeTrench", .Text = "Analyze Trench"}
         Me.PopupMenu45 = New Elegant.Ui.PopupMenu()
         Me.BTN_TrenchResults = New Elegant.Ui.Button() With {.Name = "BTN_TrenchResults", .Text = "Trench Results"}
         Me.BTN_Trench_TableResults = New Elegant.Ui.Button() With {.Name = "BTN_Trench_TableResults", .Text = "Trench Table"}
@@ -742,7 +742,7 @@ Partial Class DeepMainElegant
         Me.BTN_Edit_STRmatChanges = New Elegant.Ui.Button() With {.Name = "BTN_Edit_STRmatChanges", .Text = "Edit Material Changes"}
         Me.BTN_STRmatChange_Erase = New Elegant.Ui.Button() With {.Name = "BTN_STRmatChange_Erase", .Text = "Erase Stage Material Changes"}
         Me.BTN_STRmatChange_EraseAll = New Elegant.Ui.Button() With {.Name = "BTN_STRmatChange_EraseAll", .Text = "Erase All Material Changes"}
-        Me.SPLT_ToeFS = New Elegant.Ui.SplitButton() With {.Name = "SPLT_ToeFS", .Text = "ToeFS"}
+        Me.SPLT_ToeFS = New Elegant.Ui.SplitButton() With {.Name = "SPLT_ToeFS", .Text = "Toe FS"}
         Me.PopupMenu53 = New Elegant.Ui.PopupMenu()
         Me.TOG_ToeFS_passive = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ToeFS_passive", .Text = "Passive FS"}
         Me.TOG_ToeFS_Rotation = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ToeFS_Rotation", .Text = "Rotation FS"}
@@ -757,7 +757,7 @@ Partial Class DeepMainElegant
         Me.btnAddWallLineLoad2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddWallLineLoad2", .Text = "Add Wall Line Load"}
         Me.Separator75 = New Elegant.Ui.Separator() With {.Name = "Separator75"}
         Me.btnDrawMoment2 = New Elegant.Ui.ToggleButton() With {.Name = "btnDrawMoment2", .Text = "Add Moment"}
-        Me.btnAddPrescribed2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddPrescribed2", .Text = "Add Prescribed"}
+        Me.btnAddPrescribed2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddPrescribed2", .Text = "Add Prescribed Load"}
         Me.Separator77 = New Elegant.Ui.Separator() With {.Name = "Separator77"}
         Me.btnAddBuilding2 = New Elegant.Ui.ToggleButton() With {.Name = "btnAddBuilding2", .Text = "Add Building"}
         Me.btnDrawFooting2 = New Elegant.Ui.ToggleButton() With {.Name = "btnDrawFooting2", .Text = "Add Footing"}
@@ -787,9 +787,9 @@ Partial Class DeepMainElegant
         Me.editEditWall1 = New Elegant.Ui.SplitButton() With {.Name = "editEditWall1", .Text = "Edit Wall"}
         Me.PopupMenu58 = New Elegant.Ui.PopupMenu()
         Me.TOG_AddLeftWallBeam = New Elegant.Ui.ToggleButton() With {.Name = "TOG_AddLeftWallBeam", .Text = "Add Left Wall Beam"}
-        Me.btnEditWall2B = New Elegant.Ui.SplitButton() With {.Name = "btnEditWall2B", .Text = "EditWall2B"}
+        Me.btnEditWall2B = New Elegant.Ui.SplitButton() With {.Name = "btnEditWall2B", .Text = "Edit Wall 2"}
         Me.PopupMenu59 = New Elegant.Ui.PopupMenu()
-        Me.TOG_AddRightWallbeam = New Elegant.Ui.ToggleButton() With {.Name = "TOG_AddRightWallbeam", .Text = "AddRightWallbeam"}
+        Me.TOG_AddRightWallbeam = New Elegant.Ui.ToggleButton() With {.Name = "TOG_AddRightWallbeam", .Text = "Add Right Wall Beam"}
         Me.Separator1 = New Elegant.Ui.Separator() With {.Name = "Separator1"}
         Me.BTN_EditLoadCombs = New Elegant.Ui.Button() With {.Name = "BTN_EditLoadCombs", .Text = "Edit Load Combinations"}
         Me.BTN_LoadCombAssign = New Elegant.Ui.Button() With {.Name = "BTN_LoadCombAssign", .Text = "Assign Load Combinations"}
@@ -822,7 +822,7 @@ Partial Class DeepMainElegant
         Me.RBTM_STR_Standard_4 = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_4", .Text = "South Korean"}
         Me.BTN_SaveAsVersion2012 = New Elegant.Ui.Button() With {.Name = "BTN_SaveAsVersion2012", .Text = "Save As Version 2012", .Tag = "12"}
         Me.BTN_StageCalculations = New Elegant.Ui.Button() With {.Name = "BTN_StageCalculations", .Text = "Stage Calculations"}
-        Me.DRP_STAGES_DEL = New Elegant.Ui.DropDown() With {.Name = "DRP_STAGES_DEL", .Text = "Stages"}
+        Me.DRP_STAGES_DEL = New Elegant.Ui.DropDown() With {.Name = "DRP_STAGES_DEL", .Text = "Edit Stages"}
         Me.PopupMenu60 = New Elegant.Ui.PopupMenu()
         Me.BTN_Stage_Delete = New Elegant.Ui.Button() With {.Name = "BTN_Stage_Delete", .Text = "Delete Stage"}
         Me.BTN_Stage_Insert = New Elegant.Ui.Button() With {.Name = "BTN_Stage_Insert", .Text = "Insert Stage"}
@@ -836,11 +836,11 @@ Partial Class DeepMainElegant
         Me.Separator83 = New Elegant.Ui.Separator() With {.Name = "Separator83"}
         Me.BTN_EditWall2 = New Elegant.Ui.Button() With {.Name = "BTN_EditWall2", .Text = "Edit Wall"}
         Me.Separator82 = New Elegant.Ui.Separator() With {.Name = "Separator82"}
-        Me.BTN_EditTiebacks2 = New Elegant.Ui.Button() With {.Name = "BTN_EditTiebacks2", .Text = "EditTiebacks2"}
-        Me.BTN_EditStruts2 = New Elegant.Ui.Button() With {.Name = "BTN_EditStruts2", .Text = "EditStruts2"}
-        Me.BTN_EditSlabs2 = New Elegant.Ui.Button() With {.Name = "BTN_EditSlabs2", .Text = "EditSlabs2"}
-        Me.BTN_EditHelical2 = New Elegant.Ui.Button() With {.Name = "BTN_EditHelical2", .Text = "EditHelical2"}
-        Me.BTN_EditWales2 = New Elegant.Ui.Button() With {.Name = "BTN_EditWales2", .Text = "EditWales2"}
+        Me.BTN_EditTiebacks2 = New Elegant.Ui.Button() With {.Name = "BTN_EditTiebacks2", .Text = "Edit Tiebacks"}
+        Me.BTN_EditStruts2 = New Elegant.Ui.Button() With {.Name = "BTN_EditStruts2", .Text = "Edit Struts"}
+        Me.BTN_EditSlabs2 = New Elegant.Ui.Button() With {.Name = "BTN_EditSlabs2", .Text = "Edit Slabs"}
+        Me.BTN_EditHelical2 = New Elegant.Ui.Button() With {.Name = "BTN_EditHelical2", .Text = "Edit Helicals"}
+        Me.BTN_EditWales2 = New Elegant.Ui.Button() With {.Name = "BTN_EditWales2", .Text = "Edit Wales"}
         Me.Separator81 = New Elegant.Ui.Separator() With {.Name = "Separator81"}
         Me.BTN_EditMaterials2 = New Elegant.Ui.Button() With {.Name = "BTN_EditMaterials2", .Text = "Edit Materials"}
         Me.Separator2 = New Elegant.Ui.Separator() With {.Name = "Separator2"}
@@ -849,12 +849,12 @@ Partial Class DeepMainElegant
         Me.TREE_3D = New System.Windows.Forms.TreeView() With {.Name = "TREE_3D", .Dock = System.Windows.Forms.DockStyle.Fill}
         Me.GRB_3DWiz = New System.Windows.Forms.GroupBox() With {.Name = "GRB_3DWiz", .Text = "3DWiz", .Location = New System.Drawing.Point(3, 3)}
         Me.Separator3 = New Elegant.Ui.Separator() With {.Name = "Separator3"}
-        Me.BTN_WaleSections = New Elegant.Ui.Button() With {.Name = "BTN_WaleSections", .Text = "WaleSections"}
+        Me.BTN_WaleSections = New Elegant.Ui.Button() With {.Name = "BTN_WaleSections", .Text = "Wale Sections"}
         Me.TOG_ADD_3DSTRUT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ADD_3DSTRUT", .Text = "ADD 3DSTRUT"}
         Me.BTN_Calculate3D_Frames = New Elegant.Ui.Button() With {.Name = "BTN_Calculate3D_Frames", .Text = "Calculate3D Frames"}
         Me.BTN_Refresh3Dsupports = New Elegant.Ui.Button() With {.Name = "BTN_Refresh3Dsupports", .Text = "Refresh3Dsupports"}
         Me.TOG_ADD_3DANCHOR = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ADD_3DANCHOR", .Text = "ADD 3DANCHOR"}
-        Me.SPL_CodeOptions = New Elegant.Ui.SplitButton() With {.Name = "SPL_CodeOptions", .Text = "Steel Code"}
+        Me.SPL_CodeOptions = New Elegant.Ui.SplitButton() With {.Name = "SPL_CodeOptions", .Text = "Code Options"}
         Me.PopupMenu62 = New Elegant.Ui.PopupMenu()
         Me.TOG_BlackWhite3D = New Elegant.Ui.ToggleButton() With {.Name = "TOG_BlackWhite3D", .Text = "BlackWhite3D"}
         Me.BTN_3DExplode = New Elegant.Ui.Button() With {.Name = "BTN_3DExplode", .Text = "3DExplode"}
@@ -867,13 +867,13 @@ Partial Class DeepMainElegant
         Me.Separator84 = New Elegant.Ui.Separator() With {.Name = "Separator84"}
         Me.Separator38 = New Elegant.Ui.Separator() With {.Name = "Separator38"}
         Me.RibbonDrop_DR_BelowSub = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_DR_BelowSub", .Text = "Below Subgrade", .Tag = "Below Subgrade: "}
-        Me.DRP_BEAM_LEM = New Elegant.Ui.DropDown() With {.Name = "DRP_BEAM_LEM", .Text = "BEAM LEM"}
+        Me.DRP_BEAM_LEM = New Elegant.Ui.DropDown() With {.Name = "DRP_BEAM_LEM", .Text = "Beam Analysis"}
         Me.PopupMenu63 = New Elegant.Ui.PopupMenu()
         Me.Separator85 = New Elegant.Ui.Separator() With {.Name = "Separator85"}
-        Me.BTN_LEM_Blum = New Elegant.Ui.Button() With {.Name = "BTN_LEM_Blum", .Text = "LEM Blum", .Tag = CInt(BEAM_ANALYSIS_TYPE.BEAM_ON_ELASTIC_SP)}
-        Me.BTN_LEM_FHWA = New Elegant.Ui.Button() With {.Name = "BTN_LEM_FHWA", .Text = "LEM FHWA", .Tag = CInt(BEAM_ANALYSIS_TYPE.BEAM_ON_ELASTIC_SP_fhwa)}
-        Me.BTN_LEM_SIMPLE_SPAN_NEG = New Elegant.Ui.Button() With {.Name = "BTN_LEM_SIMPLE_SPAN_NEG", .Text = "LEM SIMPLE SPAN NEG", .Tag = CInt(BEAM_ANALYSIS_TYPE.SIMPLE_SPAN_NEG)}
-        Me.BTN_WALL_NEG_MOMENT = New Elegant.Ui.Button() With {.Name = "BTN_WALL_NEG_MOMENT", .Text = "WALL NEG MOMENT"}
+        Me.BTN_LEM_Blum = New Elegant.Ui.Button() With {.Name = "BTN_LEM_Blum", .Text = "Blum", .Tag = CInt(BEAM_ANALYSIS_TYPE.BEAM_ON_ELASTIC_SP)}
+        Me.BTN_LEM_FHWA = New Elegant.Ui.Button() With {.Name = "BTN_LEM_FHWA", .Text = "FHWA", .Tag = CInt(BEAM_ANALYSIS_TYPE.BEAM_ON_ELASTIC_SP_fhwa)}
+        Me.BTN_LEM_SIMPLE_SPAN_NEG = New Elegant.Ui.Button() With {.Name = "BTN_LEM_SIMPLE_SPAN_NEG", .Text = "Simple Span", .Tag = CInt(BEAM_ANALYSIS_TYPE.SIMPLE_SPAN_NEG)}
+        Me.BTN_WALL_NEG_MOMENT = New Elegant.Ui.Button() With {.Name = "BTN_WALL_NEG_MOMENT", .Text = "Wall Negative Moment"}
         Me.RBTM_Drive_AdaptiveApparent = New Elegant.Ui.Button() With {.Name = "RBTM_Drive_AdaptiveApparent", .Text = "Adaptive Apparent"}
         Me.RibbonGroup26 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup26", .Text = "Copy to folder"}
         Me.Separator86 = New Elegant.Ui.Separator() With {.Name = "Separator86"}
@@ -890,7 +890,7 @@ Partial Class DeepMainElegant
         Me.TOG_ShearStrength = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ShearStrength", .Text = "Shear Strength"}
         Me.Separator91 = New Elegant.Ui.Separator() With {.Name = "Separator91"}
         Me.Separator90 = New Elegant.Ui.Separator() With {.Name = "Separator90"}
-        Me.BTN_LEM_CT_SHORING_MANUAL = New Elegant.Ui.Button() With {.Name = "BTN_LEM_CT_SHORING_MANUAL", .Text = "LEM CT SHORING MANUAL", .Tag = CInt(BEAM_ANALYSIS_TYPE.CONT_SPAN_NEG)}
+        Me.BTN_LEM_CT_SHORING_MANUAL = New Elegant.Ui.Button() With {.Name = "BTN_LEM_CT_SHORING_MANUAL", .Text = "Continuous Span", .Tag = CInt(BEAM_ANALYSIS_TYPE.CONT_SPAN_NEG)}
         Me.RBTM_DR_Below_UserSlopes = New Elegant.Ui.Button() With {.Name = "RBTM_DR_Below_UserSlopes", .Text = "User Slopes"}
         Me.Separator92 = New Elegant.Ui.Separator() With {.Name = "Separator92"}
         Me.BTN_DR_UserPressureBelowGrade_Edit = New Elegant.Ui.Button() With {.Name = "BTN_DR_UserPressureBelowGrade_Edit", .Text = "User Pressure Below Grade"}
@@ -914,11 +914,11 @@ Partial Class DeepMainElegant
         Me.TOG_EQ_2RIGHT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EQ_2RIGHT", .Text = "Right"}
         Me.SPLT_NL_Arching = New Elegant.Ui.SplitButton() With {.Name = "SPLT_NL_Arching", .Text = "NL Arching"}
         Me.PopupMenu66 = New Elegant.Ui.PopupMenu()
-        Me.TOG_NL_ARCH_YES = New Elegant.Ui.ToggleButton() With {.Name = "TOG_NL_ARCH_YES", .Text = "NL ARCH YES"}
-        Me.TOG_NL_ARCH_NO = New Elegant.Ui.ToggleButton() With {.Name = "TOG_NL_ARCH_NO", .Text = "NL ARCH NO"}
+        Me.TOG_NL_ARCH_YES = New Elegant.Ui.ToggleButton() With {.Name = "TOG_NL_ARCH_YES", .Text = "Arching"}
+        Me.TOG_NL_ARCH_NO = New Elegant.Ui.ToggleButton() With {.Name = "TOG_NL_ARCH_NO", .Text = "No Arching"}
         Me.Separator95 = New Elegant.Ui.Separator() With {.Name = "Separator95"}
-        Me.TOG_WallDeltaDifferentDrive1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_WallDeltaDifferentDrive1", .Text = "WallDeltaDifferentDrive1"}
-        Me.TOG_WallDeltaDifferentDrive2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_WallDeltaDifferentDrive2", .Text = "WallDeltaDifferentDrive2"}
+        Me.TOG_WallDeltaDifferentDrive1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_WallDeltaDifferentDrive1", .Text = "Different Driving δ"}
+        Me.TOG_WallDeltaDifferentDrive2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_WallDeltaDifferentDrive2", .Text = "Different Driving δ"}
         Me.Separator96 = New Elegant.Ui.Separator() With {.Name = "Separator96"}
         Me.PAN_WALL_DELTA_DRIVE1 = New Elegant.Ui.Panel() With {.Name = "PAN_WALL_DELTA_DRIVE1"}
         Me.RTXT_Wall1_Ddrive = New Elegant.Ui.TextBox() With {.Name = "RTXT_Wall1_Ddrive"}
@@ -934,16 +934,16 @@ Partial Class DeepMainElegant
         Me.TOG_THRUST_MANUAL = New Elegant.Ui.ToggleButton() With {.Name = "TOG_THRUST_MANUAL", .Text = "Manual Thrust"}
         Me.TOG_THRUST_USER = New Elegant.Ui.ToggleButton() With {.Name = "TOG_THRUST_USER", .Text = "User Thrust"}
         Me.RBTM_STR_Standard_5 = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_5", .Text = "China"}
-        Me.BTN_DXF2 = New Elegant.Ui.Button() With {.Name = "BTN_DXF2", .Text = "DXF2"}
+        Me.BTN_DXF2 = New Elegant.Ui.Button() With {.Name = "BTN_DXF2", .Text = "DXF"}
         Me.BTN_TEST_ACTIVE_CUSTOM = New Elegant.Ui.Button() With {.Name = "BTN_TEST_ACTIVE_CUSTOM", .Text = "Custom Active Test"}
         Me.Separator98 = New Elegant.Ui.Separator() With {.Name = "Separator98"}
         Me.BTN_SheetPileCorrosion = New Elegant.Ui.Button() With {.Name = "BTN_SheetPileCorrosion", .Text = "Sheet Pile Corrosion"}
         Me.TOG_SLOPE_AUTO_SETLEFT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_AUTO_SETLEFT", .Text = "Auto Left"}
         Me.TOG_SLOPE_AUTO_SETRIGHT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_AUTO_SETRIGHT", .Text = "Auto Right"}
-        Me.BTN_HydStruts = New Elegant.Ui.Button() With {.Name = "BTN_HydStruts", .Text = "HydStruts"}
+        Me.BTN_HydStruts = New Elegant.Ui.Button() With {.Name = "BTN_HydStruts", .Text = "Hydraulic Struts"}
         Me.BTN_Drive_KaKo = New Elegant.Ui.Button() With {.Name = "BTN_Drive_KaKo", .Text = "Ka and Ko"}
         Me.RBTM_Water_Balance = New Elegant.Ui.Button() With {.Name = "RBTM_Water_Balance", .Text = "Balanced"}
-        Me.BTN_CODEMODE_ASD1989 = New Elegant.Ui.Button() With {.Name = "BTN_CODEMODE_ASD1989", .Text = "ASD 1989", .Tag = 1}
+        Me.BTN_CODEMODE_ASD1989 = New Elegant.Ui.Button() With {.Name = "BTN_CODEMODE_ASD1989", .Text = "ASD 1989 Settings", .Tag = 1}
         Me.BTN_TEST_PASSIVE_CUSTOM = New Elegant.Ui.Button() With {.Name = "BTN_TEST_PASSIVE_CUSTOM", .Text = "Custom Passive Test"}
         Me.RBTN_Results_SHapparent = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_SHapparent", .Text = "Apparent Pressures"}
         Me.Separator99 = New Elegant.Ui.Separator() With {.Name = "Separator99"}
@@ -954,7 +954,7 @@ Partial Class DeepMainElegant
         Me.Separator101 = New Elegant.Ui.Separator() With {.Name = "Separator101"}
         Me.TOG_UpdateSu = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UpdateSu", .Text = "Update Su Every Stage"}
         Me.TXT_ToeMinFS_CANT = New Elegant.Ui.TextBox() With {.Name = "TXT_ToeMinFS_CANT", .LabelText = "Min FS", .TextEditorWidth = 50, .Size = New System.Drawing.Size(100, 20)}
-        Me.BTN_HydWaleSections = New Elegant.Ui.Button() With {.Name = "BTN_HydWaleSections", .Text = "HydWaleSections"}
+        Me.BTN_HydWaleSections = New Elegant.Ui.Button() With {.Name = "BTN_HydWaleSections", .Text = "Hydraulic Wale Sections"}
         Me.BTN_DRIVE_KaMULT = New Elegant.Ui.Button() With {.Name = "BTN_DRIVE_KaMULT", .Text = "Ka Multiplier"}
         Me.Separator102 = New Elegant.Ui.Separator() With {.Name = "Separator102"}
         Me.RBTM_Water_BalanceThick = New Elegant.Ui.Button() With {.Name = "RBTM_Water_BalanceThick", .Text = "Balanced with Wall Thickness"}
@@ -969,15 +969,15 @@ Partial Class DeepMainElegant
         Me.Separator106 = New Elegant.Ui.Separator() With {.Name = "Separator106"}
         Me.BTN_SLP_CENTER_PT_LOW_SUPPORT = New Elegant.Ui.Button() With {.Name = "BTN_SLP_CENTER_PT_LOW_SUPPORT", .Text = "Center at Lowest Support"}
         Me.BTN_SLP_CENTER_PT_LOW_SUPPORT_R = New Elegant.Ui.Button() With {.Name = "BTN_SLP_CENTER_PT_LOW_SUPPORT_R", .Text = "Center at Lowest Support, Right"}
-        Me.SPLT_TIEBACK_STR_MODE = New Elegant.Ui.SplitButton() With {.Name = "SPLT_TIEBACK_STR_MODE", .Text = "TIEBACK STR MODE"}
+        Me.SPLT_TIEBACK_STR_MODE = New Elegant.Ui.SplitButton() With {.Name = "SPLT_TIEBACK_STR_MODE", .Text = "Tieback Structural Mode"}
         Me.PopupMenu68 = New Elegant.Ui.PopupMenu()
         Me.TOG_TB_STR_DEFAULT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TB_STR_DEFAULT", .Text = "Default", .Tag = 0}
         Me.TOG_TB_STR_Custom = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TB_STR_Custom", .Text = "Custom", .Tag = 1}
         Me.TOG_TB_STR_CODE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TB_STR_CODE", .Text = "Code", .Tag = 2}
         Me.ButtonGenerateHoloLink = New System.Windows.Forms.Button() With {.Name = "ButtonGenerateHoloLink", .Text = "ButtonGenerateHoloLink", .Location = New System.Drawing.Point(3, 29)}
-        Me.TOG_ShowSPT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ShowSPT", .Text = "ShowSPT"}
+        Me.TOG_ShowSPT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ShowSPT", .Text = "Show SPT"}
         Me.Separator74 = New Elegant.Ui.Separator() With {.Name = "Separator74"}
-        Me.BTN_Est_FromSPT = New Elegant.Ui.Button() With {.Name = "BTN_Est_FromSPT", .Text = "Est FromSPT"}
+        Me.BTN_Est_FromSPT = New Elegant.Ui.Button() With {.Name = "BTN_Est_FromSPT", .Text = "Estimate from SPT"}
         Me.RBTM_STR_Standard_6 = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_6", .Text = "Australia"}
         Me.TOG_FS_embed_Circ = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FS_embed_Circ", .Text = "Circular Embedment FS"}
         Me.BTN_Settle3D = New Elegant.Ui.Button() With {.Name = "BTN_Settle3D", .Text = "Settle3D"}
@@ -991,8 +991,8 @@ Partial Class DeepMainElegant
         Me.BTN_BOR_EXACT = New Elegant.Ui.Button() With {.Name = "BTN_BOR_EXACT", .Text = "Boring at Position", .Tag = BoringShow_OnActualLocation}
         Me.BTN_BOR_SIDE = New Elegant.Ui.Button() With {.Name = "BTN_BOR_SIDE", .Text = "Boring at Side", .Tag = BoringShow_OnSide}
         Me.BTN_BOR_SIDE_TABLE = New Elegant.Ui.Button() With {.Name = "BTN_BOR_SIDE_TABLE", .Text = "Boring Table at Side", .Tag = BoringShow_OnSideAndTable}
-        Me.BTN_GenHoloItems = New Elegant.Ui.Button() With {.Name = "BTN_GenHoloItems", .Text = "Holo Link"}
-        Me.TOG_CNmethodStiffness = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CNmethodStiffness", .Text = "CNmethodStiffness"}
+        Me.BTN_GenHoloItems = New Elegant.Ui.Button() With {.Name = "BTN_GenHoloItems", .Text = "Generate Holo Link"}
+        Me.TOG_CNmethodStiffness = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CNmethodStiffness", .Text = "CN Method Support Stiffness"}
         Me.Panel13 = New Elegant.Ui.Panel() With {.Name = "Panel13"}
         Me.Panel14 = New Elegant.Ui.Panel() With {.Name = "Panel14"}
         Me.Panel15 = New Elegant.Ui.Panel() With {.Name = "Panel15"}
@@ -1000,30 +1000,30 @@ Partial Class DeepMainElegant
         Me.Panel17 = New Elegant.Ui.Panel() With {.Name = "Panel17"}
         Me.RibbonContextualTabGroup1 = New Elegant.Ui.RibbonContextualTabGroup()
         Me.RibbonGroupFEM = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupFEM", .Text = "FEM results"}
-        Me.TOG_FEM_Uwater = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_Uwater", .Text = "FEM Uwater", .Tag = FEM_Plotter.RES_WATER_U}
-        Me.TOG_FEM_WaterH = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_WaterH", .Text = "FEM WaterH", .Tag = FEM_Plotter.RES_WATER_H}
-        Me.TOG_FEM_SVT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_SVT", .Text = "FEM SVT", .Tag = FEM_Plotter.RES_SIGMAZZ_TOT}
-        Me.TOG_FEM_SVE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_SVE", .Text = "FEM SVE", .Tag = FEM_Plotter.RES_SIGMAZZ_EFF}
-        Me.TOG_FEM_MESH = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_MESH", .Text = "FEM MESH"}
+        Me.TOG_FEM_Uwater = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_Uwater", .Text = "Water Pressure", .Tag = FEM_Plotter.RES_WATER_U}
+        Me.TOG_FEM_WaterH = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_WaterH", .Text = "Water Head", .Tag = FEM_Plotter.RES_WATER_H}
+        Me.TOG_FEM_SVT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_SVT", .Text = "Total Vertical Stress", .Tag = FEM_Plotter.RES_SIGMAZZ_TOT}
+        Me.TOG_FEM_SVE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_SVE", .Text = "Effective Vertical Stress", .Tag = FEM_Plotter.RES_SIGMAZZ_EFF}
+        Me.TOG_FEM_MESH = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_MESH", .Text = "Mesh"}
         Me.RibbonTabPage3 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage3", .Text = "View"}
         Me.RibbonTabPage4 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage4", .Text = "Reports, cost and schedule"}
         Me.RibbonTabPage8 = New Elegant.Ui.RibbonTabPage() With {.Name = "RibbonTabPage8", .Text = "Result views"}
-        Me.TOG_FEM_ShE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_ShE", .Text = "FEM ShE", .Tag = FEM_Plotter.RES_SIGMAXX}
-        Me.TOG_FEM_SHEAR = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_SHEAR", .Text = "FEM SHEAR", .Tag = FEM_Plotter.RES_SHEAR_T}
-        Me.TOG_FEM_DX = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_DX", .Text = "FEM DX", .Tag = FEM_Plotter.RES_DX}
-        Me.TOG_FEM_DZ = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_DZ", .Text = "FEM DZ", .Tag = FEM_Plotter.RES_DZ}
+        Me.TOG_FEM_ShE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_ShE", .Text = "Horizontal Stress", .Tag = FEM_Plotter.RES_SIGMAXX}
+        Me.TOG_FEM_SHEAR = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_SHEAR", .Text = "Shear Stress", .Tag = FEM_Plotter.RES_SHEAR_T}
+        Me.TOG_FEM_DX = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_DX", .Text = "DX", .Tag = FEM_Plotter.RES_DX}
+        Me.TOG_FEM_DZ = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_DZ", .Text = "DZ", .Tag = FEM_Plotter.RES_DZ}
         Me.SeparatorFEM = New Elegant.Ui.Separator() With {.Name = "SeparatorFEM"}
         Me.RBTM_Analysis_FEM = New Elegant.Ui.Button() With {.Name = "RBTM_Analysis_FEM", .Text = "Finite Elements"}
         Me.RBTM_Analysis_FEM_LEM = New Elegant.Ui.Button() With {.Name = "RBTM_Analysis_FEM_LEM", .Text = "LEM + FEM"}
         Me.Separator107 = New Elegant.Ui.Separator() With {.Name = "Separator107"}
-        Me.TOG_TOE_FS_UseTipResistance = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TOE_FS_UseTipResistance", .Text = "TOE FS UseTipResistance"}
+        Me.TOG_TOE_FS_UseTipResistance = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TOE_FS_UseTipResistance", .Text = "Use Tip Resistance"}
         Me.BTN_OPT_SUPPORT_LOCATIONS = New Elegant.Ui.Button() With {.Name = "BTN_OPT_SUPPORT_LOCATIONS", .Text = "OPT SUPPORT LOCATIONS"}
         Me.RBTM_RES_D_DM72 = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D_DM72", .Text = "DM72"}
         Me.RBTM_RES_D2_DM72 = New Elegant.Ui.Button() With {.Name = "RBTM_RES_D2_DM72", .Text = "DM72"}
         Me.Separator108 = New Elegant.Ui.Separator() With {.Name = "Separator108"}
-        Me.TOG_FS_TIP_WEDGE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FS_TIP_WEDGE", .Text = "FS TIP WEDGE"}
-        Me.TOG_FE_DEFORMED_MESH = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FE_DEFORMED_MESH", .Text = "FE DEFORMED MESH", .Tag = FEM_Plotter.RES_DEFORMATION}
-        Me.TOG_FE_YIELD_POINTS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FE_YIELD_POINTS", .Text = "FE YIELD POINTS", .Tag = FEM_Plotter.RES_YIELDEDELEMENTS}
+        Me.TOG_FS_TIP_WEDGE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FS_TIP_WEDGE", .Text = "Tip Wedge FS"}
+        Me.TOG_FE_DEFORMED_MESH = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FE_DEFORMED_MESH", .Text = "Deformed Mesh", .Tag = FEM_Plotter.RES_DEFORMATION}
+        Me.TOG_FE_YIELD_POINTS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FE_YIELD_POINTS", .Text = "Yield Points", .Tag = FEM_Plotter.RES_YIELDEDELEMENTS}
         Me.BTN_CheckUpdates = New Elegant.Ui.Button() With {.Name = "BTN_CheckUpdates", .Text = "Check Updates"}
         Me.RBTM_STR_Standard_1_CAN = New Elegant.Ui.Button() With {.Name = "RBTM_STR_Standard_1_CAN", .Text = "CAN"}
         Me.SeparatorDM = New Elegant.Ui.Separator() With {.Name = "SeparatorDM"}
@@ -1038,8 +1038,8 @@ Partial Class DeepMainElegant
         Me.CNTM_R3D_DEACT = New System.Windows.Forms.ToolStripMenuItem() With {.Name = "CNTM_R3D_DEACT", .Text = "R3D DEACT"}
         Me.Separator109 = New Elegant.Ui.Separator() With {.Name = "Separator109"}
         Me.TOG_EQ_ActiveCFS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EQ_ActiveCFS", .Text = "Seismic Active Wedge"}
-        Me.TOG_SLP_USERAUTOSTART = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLP_USERAUTOSTART", .Text = "SLP USERAUTOSTART"}
-        Me.TOG_SLP_DRAW_USERAUTOSTART = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLP_DRAW_USERAUTOSTART", .Text = "SLP DRAW USERAUTOSTART"}
+        Me.TOG_SLP_USERAUTOSTART = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLP_USERAUTOSTART", .Text = "User Auto Start"}
+        Me.TOG_SLP_DRAW_USERAUTOSTART = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLP_DRAW_USERAUTOSTART", .Text = "Draw User Auto Start"}
         Me.TOG_EQ_MO_TO_ROCK = New Elegant.Ui.ToggleButton() With {.Name = "TOG_EQ_MO_TO_ROCK", .Text = "M-O to Rock"}
         Me.BTN_MinDrivingPressures = New Elegant.Ui.Button() With {.Name = "BTN_MinDrivingPressures", .Text = "Min Driving Pressures"}
         Me.DRP_3D_DRAW = New Elegant.Ui.DropDown() With {.Name = "DRP_3D_DRAW", .Text = "3D DRAW"}
@@ -1050,7 +1050,7 @@ Partial Class DeepMainElegant
         Me.BTN_Calc3D_Settings = New Elegant.Ui.Button() With {.Name = "BTN_Calc3D_Settings", .Text = "Calc3D Settings"}
         Me.BTN_Drive_WMATA = New Elegant.Ui.Button() With {.Name = "BTN_Drive_WMATA", .Text = "WMATA"}
         Me.Separator110 = New Elegant.Ui.Separator() With {.Name = "Separator110"}
-        Me.BTN_LEM_WMATA = New Elegant.Ui.Button() With {.Name = "BTN_LEM_WMATA", .Text = "LEM WMATA", .Tag = 4}
+        Me.BTN_LEM_WMATA = New Elegant.Ui.Button() With {.Name = "BTN_LEM_WMATA", .Text = "WMATA", .Tag = 4}
         Me.MNU_UseRightWall = New Elegant.Ui.SplitButton() With {.Name = "MNU_UseRightWall", .Text = "UseRightWall"}
         Me.PopupMenu70 = New Elegant.Ui.PopupMenu()
         Me.BTN_ADD_WALLRIGHT = New Elegant.Ui.Button() With {.Name = "BTN_ADD_WALLRIGHT", .Text = "Add Right Wall"}
@@ -1063,14 +1063,14 @@ Partial Class DeepMainElegant
         Me.Separator112 = New Elegant.Ui.Separator() With {.Name = "Separator112"}
         Me.BTN_FEM_OPT = New Elegant.Ui.Button() With {.Name = "BTN_FEM_OPT", .Text = "FEM Options"}
         Me.Separator113 = New Elegant.Ui.Separator() With {.Name = "Separator113"}
-        Me.TOG_FS_ROT_NETMETHOD = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FS_ROT_NETMETHOD", .Text = "FS ROT NETMETHOD"}
+        Me.TOG_FS_ROT_NETMETHOD = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FS_ROT_NETMETHOD", .Text = "Rotation FS Net Method"}
         Me.Separator114 = New Elegant.Ui.Separator() With {.Name = "Separator114"}
         Me.Separator115 = New Elegant.Ui.Separator() With {.Name = "Separator115"}
         Me.BTN_PassiveSofteningOpt = New Elegant.Ui.Button() With {.Name = "BTN_PassiveSofteningOpt", .Text = "Passive Softening"}
         Me.TOG_ADD_TRAIN_LOAD = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ADD_TRAIN_LOAD", .Text = "Add Train Load"}
-        Me.TOG_FEM_Uexcess = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_Uexcess", .Text = "FEM Uexcess", .Tag = FEM_Plotter.RES_WATER_EXCESPOREPRESSURE}
+        Me.TOG_FEM_Uexcess = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_Uexcess", .Text = "Excess Pore Pressure", .Tag = FEM_Plotter.RES_WATER_EXCESPOREPRESSURE}
         Me.Separator116 = New Elegant.Ui.Separator() With {.Name = "Separator116"}
-        Me.BTN_EditBearingPlates = New Elegant.Ui.Button() With {.Name = "BTN_EditBearingPlates", .Text = "EditBearingPlates"}
+        Me.BTN_EditBearingPlates = New Elegant.Ui.Button() With {.Name = "BTN_EditBearingPlates", .Text = "Edit Bearing Plates"}
         Me.TimerVoice = New System.Windows.Forms.Timer()
         Me.BTN_SteppedWalls_Opt = New Elegant.Ui.Button() With {.Name = "BTN_SteppedWalls_Opt", .Text = "Stepped Walls"}
         Me.Separator117 = New Elegant.Ui.Separator() With {.Name = "Separator117"}
@@ -1154,7 +1154,7 @@ Partial Class DeepMainElegant
         Me.TOG_Show_AtterbergLimits = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Show_AtterbergLimits", .Text = "Show Atterberg Limits"}
         Me.BTN_OCR_TESTS = New Elegant.Ui.Button() With {.Name = "BTN_OCR_TESTS", .Text = "OCR Tests"}
         Me.TOG_Show_OCR_Tests = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Show_OCR_Tests", .Text = "Show OCR Tests"}
-        Me.TOG_TestsTableView = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TestsTableView", .Text = "TestsTableView"}
+        Me.TOG_TestsTableView = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TestsTableView", .Text = "Tests Table View"}
         Me.Panel21 = New System.Windows.Forms.Panel() With {.Name = "Panel21", .Location = New System.Drawing.Point(3, 29)}
         Me.BTN_SOIL_EST_MAP_DOWN = New Elegant.Ui.Button() With {.Name = "BTN_SOIL_EST_MAP_DOWN", .Text = "Map Down"}
         Me.BTN_SOIL_EST_MAP_UP = New Elegant.Ui.Button() With {.Name = "BTN_SOIL_EST_MAP_UP", .Text = "Map Up"}
@@ -1192,7 +1192,7 @@ Partial Class DeepMainElegant
         Me.TOG_BC_Meyerhoff_1963 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_BC_Meyerhoff_1963", .Text = "Meyerhof 1963"}
         Me.TOG_BC_HANSEN_1970 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_BC_HANSEN_1970", .Text = "Hansen 1970"}
         Me.TOG_BC_EC7 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_BC_EC7", .Text = "EC7"}
-        Me.TOG_ADD_RAKER_PILE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ADD_RAKER_PILE", .Text = "ADD RAKER PILE"}
+        Me.TOG_ADD_RAKER_PILE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ADD_RAKER_PILE", .Text = "Add Raker Pile"}
         Me.Separator135 = New Elegant.Ui.Separator() With {.Name = "Separator135"}
         Me.TOG_DAMAGE_COST_DO_NOT_PERFORM = New Elegant.Ui.CheckBox() With {.Name = "TOG_DAMAGE_COST_DO_NOT_PERFORM", .Text = "DAMAGE COST DO NOT PERFORM"}
         Me.TXT_FS_Shaft = New Elegant.Ui.TextBox() With {.Name = "TXT_FS_Shaft", .LabelText = "FS Shaft", .TextEditorWidth = 50, .Size = New System.Drawing.Size(120, 20)}
@@ -1219,7 +1219,7 @@ Partial Class DeepMainElegant
         Me.BTN_runSensitivity = New Elegant.Ui.Button() With {.Name = "BTN_runSensitivity", .Text = "runSensitivity"}
         Me.CBX_Sens_Variable = New Elegant.Ui.ComboBox() With {.Name = "CBX_Sens_Variable"}
         Me.TOG_FEM_PERFORM_C_PHI = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_PERFORM_C_PHI", .Text = "FEM PERFORM C PHI"}
-        Me.DRP_FE_SEC = New Elegant.Ui.DropDown() With {.Name = "DRP_FE_SEC", .Text = "FE SEC"}
+        Me.DRP_FE_SEC = New Elegant.Ui.DropDown() With {.Name = "DRP_FE_SEC", .Text = "Sections"}
         Me.PopupMenu76 = New Elegant.Ui.PopupMenu()
         Me.TOG_DRAW_FE_SECTION = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_FE_SECTION", .Text = "Draw Section"}
         Me.TOG_FE_SECTIONS_HIDE = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FE_SECTIONS_HIDE", .Text = "Hide Sections"}
@@ -1452,8 +1452,8 @@ Partial Class DeepMainElegant
         Me.SPLT_Wizard2D = New Elegant.Ui.SplitButton() With {.Name = "SPLT_Wizard2D", .Text = "2D Wizard"}
         Me.PopupMenu92 = New Elegant.Ui.PopupMenu()
         Me.BTN_SOE_Wizard = New Elegant.Ui.Button() With {.Name = "BTN_SOE_Wizard", .Text = "SOE Wizard"}
-        Me.BTN_BasementWiz = New Elegant.Ui.Button() With {.Name = "BTN_BasementWiz", .Text = "BasementWiz"}
-        Me.BTN_StationWizFull = New Elegant.Ui.Button() With {.Name = "BTN_StationWizFull", .Text = "StationWizFull"}
+        Me.BTN_BasementWiz = New Elegant.Ui.Button() With {.Name = "BTN_BasementWiz", .Text = "Basement Wizard"}
+        Me.BTN_StationWizFull = New Elegant.Ui.Button() With {.Name = "BTN_StationWizFull", .Text = "Station Wizard"}
     End Sub
 
     Private Sub InitializeComponentPart5()
@@ -1475,16 +1475,16 @@ Partial Class DeepMainElegant
         Me.TOG_FEMprin_s2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMprin_s2", .Text = "σ2"}
         Me.TOG_FEMprin_s3 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEMprin_s3", .Text = "σ3"}
         Me.RBTM_Water_UnconfinedFlow = New Elegant.Ui.Button() With {.Name = "RBTM_Water_UnconfinedFlow", .Text = "Unconfined Flow"}
-        Me.DRP_FE_SHOW = New Elegant.Ui.DropDown() With {.Name = "DRP_FE_SHOW", .Text = "FE SHOW"}
+        Me.DRP_FE_SHOW = New Elegant.Ui.DropDown() With {.Name = "DRP_FE_SHOW", .Text = "Show"}
         Me.PopupMenu95 = New Elegant.Ui.PopupMenu()
         Me.TOG_DRAW_FE_ShowEle = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_FE_ShowEle", .Text = "Show Elements"}
         Me.TOG_DRAW_FE_ShowNodes = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_FE_ShowNodes", .Text = "Show Nodes"}
         Me.Separator139BCC = New Elegant.Ui.Separator() With {.Name = "Separator139BCC"}
         Me.TOG_RT_BC_IncludeMsoilRESX = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RT_BC_IncludeMsoilRESX", .Text = "Include Soil Moment"}
-        Me.TOG_FEM_normu = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_normu", .Text = "Normalized u", .Tag = FEM_Plotter.RES_abs_DU}
+        Me.TOG_FEM_normu = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_normu", .Text = "Total Displacement", .Tag = FEM_Plotter.RES_abs_DU}
         Me.BTN_SuProfileList = New Elegant.Ui.Button() With {.Name = "BTN_SuProfileList", .Text = "Su Profiles"}
         Me.BTN_SuProfileAssign = New Elegant.Ui.Button() With {.Name = "BTN_SuProfileAssign", .Text = "Assign Su Profile"}
-        Me.BTN_STRC_IS800_2007 = New Elegant.Ui.Button() With {.Name = "BTN_STRC_IS800_2007", .Text = "IS 800 2007", .Tag = 18}
+        Me.BTN_STRC_IS800_2007 = New Elegant.Ui.Button() With {.Name = "BTN_STRC_IS800_2007", .Text = "IS 800: 2007 Settings", .Tag = 18}
         Me.Separator139 = New Elegant.Ui.Separator() With {.Name = "Separator139"}
         Me.TOG_UTL_CONTOURS_axialStrain = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UTL_CONTOURS_axialStrain", .Text = "Axial Strain", .Tag = LineResults3d.Contour_AxialStrain}
         Me.TOG_UTL_CONTOURS_ShearStrainV = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UTL_CONTOURS_ShearStrainV", .Text = "Vertical Shear Strain", .Tag = LineResults3d.Contour_ShearStrainVertical}
@@ -1538,13 +1538,13 @@ Partial Class DeepMainElegant
         Me.BTN_FEM_SEISMIC_TIMEHISTORY = New Elegant.Ui.Button() With {.Name = "BTN_FEM_SEISMIC_TIMEHISTORY", .Text = "Time History"}
         Me.Ribbon_Dynamic_PostProcess = New Elegant.Ui.RibbonGroup() With {.Name = "Ribbon_Dynamic_PostProcess", .Text = "Dynamic results"}
         Me.CBX_dynamicTimestepView = New Elegant.Ui.ComboBox() With {.Name = "CBX_dynamicTimestepView"}
-        Me.BTN_dynamicShowAnalysis = New Elegant.Ui.Button() With {.Name = "BTN_dynamicShowAnalysis", .Text = "dynamicShowAnalysis"}
-        Me.BTN_FEM_THoptions = New Elegant.Ui.Button() With {.Name = "BTN_FEM_THoptions", .Text = "FEM THoptions"}
+        Me.BTN_dynamicShowAnalysis = New Elegant.Ui.Button() With {.Name = "BTN_dynamicShowAnalysis", .Text = "Play Analysis"}
+        Me.BTN_FEM_THoptions = New Elegant.Ui.Button() With {.Name = "BTN_FEM_THoptions", .Text = "Time History Options"}
         Me.Separator159E = New Elegant.Ui.Separator() With {.Name = "Separator159E"}
         Me.BTN_ImportUtilitiesShapeFile = New Elegant.Ui.Button() With {.Name = "BTN_ImportUtilitiesShapeFile", .Text = "ImportUtilitiesShapeFile"}
         Me.BTN_ImportSubwayLinesShapeFiles = New Elegant.Ui.Button() With {.Name = "BTN_ImportSubwayLinesShapeFiles", .Text = "ImportSubwayLinesShapeFiles"}
         Me.VideoTimerdyn = New System.Windows.Forms.Timer()
-        Me.TOG_IgnoreHoopAction = New Elegant.Ui.ToggleButton() With {.Name = "TOG_IgnoreHoopAction", .Text = "IgnoreHoopAction"}
+        Me.TOG_IgnoreHoopAction = New Elegant.Ui.ToggleButton() With {.Name = "TOG_IgnoreHoopAction", .Text = "Ignore Hoop Action"}
         Me.Separator159 = New Elegant.Ui.Separator() With {.Name = "Separator159"}
         Me.BTN_ImportSoils = New Elegant.Ui.Button() With {.Name = "BTN_ImportSoils", .Text = "ImportSoils"}
         Me.BTN_ExportSoilsBorings = New Elegant.Ui.Button() With {.Name = "BTN_ExportSoilsBorings", .Text = "ExportSoilsBorings"}
@@ -1594,14 +1594,14 @@ Partial Class DeepMainElegant
         Me.TOG_DRAW_STONE_COLUMN = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_STONE_COLUMN", .Text = "DRAW STONE COLUMN"}
         Me.TOG_DRAW_STONE_COLUMN_GROUP = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_STONE_COLUMN_GROUP", .Text = "DRAW STONE COLUMN GROUP"}
         Me.BTN_STONEC_DEL_ALL = New Elegant.Ui.Button() With {.Name = "BTN_STONEC_DEL_ALL", .Text = "STONEC DEL ALL"}
-        Me.BTN_WIZ_EMBANKMENT = New Elegant.Ui.Button() With {.Name = "BTN_WIZ_EMBANKMENT", .Text = "WIZ EMBANKMENT"}
+        Me.BTN_WIZ_EMBANKMENT = New Elegant.Ui.Button() With {.Name = "BTN_WIZ_EMBANKMENT", .Text = "Embankment Wizard"}
         Me.BTN_RailwaySpeedProf = New Elegant.Ui.Button() With {.Name = "BTN_RailwaySpeedProf", .Text = "RailwaySpeedProf"}
         Me.BTN_FEM_CALC_RESUME_FROM_LAST = New Elegant.Ui.Button() With {.Name = "BTN_FEM_CALC_RESUME_FROM_LAST", .Text = "FEM CALC RESUME FROM LAST"}
         Me.BTN_EQUATIONS_INCLUDE = New Elegant.Ui.Button() With {.Name = "BTN_EQUATIONS_INCLUDE", .Text = "EQUATIONS INCLUDE"}
         Me.Separator163CD = New Elegant.Ui.Separator() With {.Name = "Separator163CD"}
         Me.BTN_LaunchCadmapper = New Elegant.Ui.Button() With {.Name = "BTN_LaunchCadmapper", .Text = "LaunchCadmapper"}
         Me.TOG_GRAV_HIGH_FS_ROT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_GRAV_HIGH_FS_ROT", .Text = "GRAV HIGH FS ROT"}
-        Me.BTN_3D_WIZ_CATERPILLAR_SOE = New Elegant.Ui.Button() With {.Name = "BTN_3D_WIZ_CATERPILLAR_SOE", .Text = "3D WIZ CATERPILLAR SOE"}
+        Me.BTN_3D_WIZ_CATERPILLAR_SOE = New Elegant.Ui.Button() With {.Name = "BTN_3D_WIZ_CATERPILLAR_SOE", .Text = "3D Caterpillar Wizard"}
         Me.BTN_3D_FEM_VIEW_MODEL = New Elegant.Ui.Button() With {.Name = "BTN_3D_FEM_VIEW_MODEL", .Text = "3D FEM VIEW MODEL"}
         Me.TOG_DRAW_WALL_TO_INSERT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DRAW_WALL_TO_INSERT", .Text = "DRAW WALL TO INSERT"}
         Me.BTN_timeDomainResults = New Elegant.Ui.Button() With {.Name = "BTN_timeDomainResults", .Text = "timeDomainResults"}
@@ -1647,7 +1647,7 @@ Partial Class DeepMainElegant
         Me.TOG_OPTIMIZE_TUNNEL_LINING = New Elegant.Ui.ToggleButton() With {.Name = "TOG_OPTIMIZE_TUNNEL_LINING", .Text = "OPTIMIZE TUNNEL LINING"}
         Me.DRP_Tunnel2D = New Elegant.Ui.DropDown() With {.Name = "DRP_Tunnel2D", .Text = "Tunnel2D"}
         Me.PopupMenu109 = New Elegant.Ui.PopupMenu()
-        Me.TOG_FEM_HideTunnelResults = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_HideTunnelResults", .Text = "FEM HideTunnelResults"}
+        Me.TOG_FEM_HideTunnelResults = New Elegant.Ui.ToggleButton() With {.Name = "TOG_FEM_HideTunnelResults", .Text = "Hide Tunnel Results"}
         Me.TOG_SHOW_TUNNEL_JOINT_STRESSES = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SHOW_TUNNEL_JOINT_STRESSES", .Text = "SHOW TUNNEL JOINT STRESSES"}
         Me.TOG_TUNNEL_JOINT_ROTATIONS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_TUNNEL_JOINT_ROTATIONS", .Text = "TUNNEL JOINT ROTATIONS"}
         Me.BTN_TunnelDataOpts = New Elegant.Ui.Button() With {.Name = "BTN_TunnelDataOpts", .Text = "TunnelDataOpts"}
@@ -1667,11 +1667,11 @@ Partial Class DeepMainElegant
         Me.BTN_SCODES_PAS8610_2016 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_PAS8610_2016", .Text = "PAS 8610 2016"}
         Me.BTN_SCODES_AREAMA_2019 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_AREAMA_2019", .Text = "AREMA 2019"}
         Me.Separator165 = New Elegant.Ui.Separator() With {.Name = "Separator165"}
-        Me.BTN_SoilStatisticalProp = New Elegant.Ui.Button() With {.Name = "BTN_SoilStatisticalProp", .Text = "SoilStatisticalProp"}
+        Me.BTN_SoilStatisticalProp = New Elegant.Ui.Button() With {.Name = "BTN_SoilStatisticalProp", .Text = "Statistical Soil Properties"}
         Me.Separator166 = New Elegant.Ui.Separator() With {.Name = "Separator166"}
-        Me.TOG_ANALYSIS_STATISTICAL = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ANALYSIS_STATISTICAL", .Text = "ANALYSIS STATISTICAL"}
+        Me.TOG_ANALYSIS_STATISTICAL = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ANALYSIS_STATISTICAL", .Text = "Statistical Analysis"}
         Me.Separator167CC = New Elegant.Ui.Separator() With {.Name = "Separator167CC"}
-        Me.BTN_STAT_SETTINGS = New Elegant.Ui.Button() With {.Name = "BTN_STAT_SETTINGS", .Text = "STAT SETTINGS"}
+        Me.BTN_STAT_SETTINGS = New Elegant.Ui.Button() With {.Name = "BTN_STAT_SETTINGS", .Text = "Statistics Settings"}
         Me.BTN_SCODES_ASCE7_22_LRFD = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_ASCE7_22_LRFD", .Text = "ASCE 7-22 LRFD"}
         Me.Separator167 = New Elegant.Ui.Separator() With {.Name = "Separator167"}
         Me.Separator168FW = New Elegant.Ui.Separator() With {.Name = "Separator168FW"}
@@ -1942,8 +1942,8 @@ Partial Class DeepMainElegant
         Me.Panel9 = New System.Windows.Forms.Panel() With {.Name = "Panel9", .Location = New System.Drawing.Point(3, 3)}
         Me.Separator13 = New Elegant.Ui.Separator() With {.Name = "Separator13"}
         Me.Separator14 = New Elegant.Ui.Separator() With {.Name = "Separator14"}
-        Me.RBTM_CONC_ITA2000_ULT = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_ITA2000_ULT", .Text = "Italian 2000 Ultimate"}
-        Me.RBTM_CONC_ITA2000_ALL = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_ITA2000_ALL", .Text = "Italian 2000 Allowable"}
+        Me.RBTM_CONC_ITA2000_ULT = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_ITA2000_ULT", .Text = "Italia 2000 - Service"}
+        Me.RBTM_CONC_ITA2000_ALL = New Elegant.Ui.Button() With {.Name = "RBTM_CONC_ITA2000_ALL", .Text = "Italia 2000 - Strength"}
         Me.RibbonGroup3 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup3", .Text = "Ratios"}
         Me.TOG_RAT_COMB = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RAT_COMB", .Text = "Combined Ratio"}
         Me.TOG_RAT_Moment = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RAT_Moment", .Text = "Moment Ratio"}
@@ -1960,7 +1960,7 @@ Partial Class DeepMainElegant
         Me.TOG_SLP_ANAL_BISHOP = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLP_ANAL_BISHOP", .Text = "Bishop"}
         Me.Separator67 = New Elegant.Ui.Separator() With {.Name = "Separator67"}
         Me.Separator68 = New Elegant.Ui.Separator() With {.Name = "Separator68"}
-        Me.BTN_STRC_EUR_ALLOW = New Elegant.Ui.Button() With {.Name = "BTN_STRC_EUR_ALLOW", .Text = "European Allowable", .Tag = 5}
+        Me.BTN_STRC_EUR_ALLOW = New Elegant.Ui.Button() With {.Name = "BTN_STRC_EUR_ALLOW", .Text = "Eurocode Allowable Settings", .Tag = 5}
         Me.BTN_SCODES_GEN_EUR_DA1 = New Elegant.Ui.Button() With {.Name = "BTN_SCODES_GEN_EUR_DA1", .Text = "EC7 DA1"}
         Me.Separator69 = New Elegant.Ui.Separator() With {.Name = "Separator69"}
         Me.Separator70 = New Elegant.Ui.Separator() With {.Name = "Separator70"}
@@ -2043,9 +2043,9 @@ Partial Class DeepMainElegant
         Me.Separator24 = New Elegant.Ui.Separator() With {.Name = "Separator24"}
         Me.BTN_GenerateAllDS = New Elegant.Ui.Button() With {.Name = "BTN_GenerateAllDS", .Text = "Generate All Sections"}
         Me.PopupMenu32 = New Elegant.Ui.PopupMenu()
-        Me.BTN_STRC_US_ALLOW = New Elegant.Ui.Button() With {.Name = "BTN_STRC_US_ALLOW", .Text = "US Allowable", .Tag = 1}
-        Me.BTN_STRC_US_LRFD = New Elegant.Ui.Button() With {.Name = "BTN_STRC_US_LRFD", .Text = "US LRFD", .Tag = 2}
-        Me.BTN_STRC_EUR = New Elegant.Ui.Button() With {.Name = "BTN_STRC_EUR", .Text = "European", .Tag = 0}
+        Me.BTN_STRC_US_ALLOW = New Elegant.Ui.Button() With {.Name = "BTN_STRC_US_ALLOW", .Text = "US Allowable Settings", .Tag = 1}
+        Me.BTN_STRC_US_LRFD = New Elegant.Ui.Button() With {.Name = "BTN_STRC_US_LRFD", .Text = "US LRFD Settings", .Tag = 2}
+        Me.BTN_STRC_EUR = New Elegant.Ui.Button() With {.Name = "BTN_STRC_EUR", .Text = "Eurocode 2, 3 Settings", .Tag = 0}
         Me.Separator25 = New Elegant.Ui.Separator() With {.Name = "Separator25"}
         Me.Separator26 = New Elegant.Ui.Separator() With {.Name = "Separator26"}
         Me.BTN_CodeAdvanced = New Elegant.Ui.Button() With {.Name = "BTN_CodeAdvanced", .Text = "Advanced"}
@@ -2053,15 +2053,15 @@ Partial Class DeepMainElegant
         Me.RibbonGroup5 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup5", .Text = "Capacity checks"}
         Me.CHK_Use_Custom_FS_TBGEO = New Elegant.Ui.CheckBox() With {.Name = "CHK_Use_Custom_FS_TBGEO", .Text = "Use Custom FS TBGEO"}
         Me.TXT_Tieback_FS_Geo = New Elegant.Ui.TextBox() With {.Name = "TXT_Tieback_FS_Geo"}
-        Me.TOG_ShowMcap = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ShowMcap", .Text = "ShowMcap"}
-        Me.TOG_ShowVcap = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ShowVcap", .Text = "ShowVcap"}
+        Me.TOG_ShowMcap = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ShowMcap", .Text = "Show Moment Capacity"}
+        Me.TOG_ShowVcap = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ShowVcap", .Text = "Show Shear Capacity"}
         Me.Separator27 = New Elegant.Ui.Separator() With {.Name = "Separator27"}
-        Me.TOG_ConsiderServiceConc = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ConsiderServiceConc", .Text = "ConsiderServiceConc"}
+        Me.TOG_ConsiderServiceConc = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ConsiderServiceConc", .Text = "Consider Service Concrete"}
         Me.RBTN_Results_Axial = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_Axial", .Text = "Axial"}
-        Me.RBTN_Results_iHYD = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_iHYD", .Text = "iHYD"}
-        Me.BTN_STRC_ITA = New Elegant.Ui.Button() With {.Name = "BTN_STRC_ITA", .Text = "Italian", .Tag = 3}
+        Me.RBTN_Results_iHYD = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Results_iHYD", .Text = "Hydraulic Gradient"}
+        Me.BTN_STRC_ITA = New Elegant.Ui.Button() With {.Name = "BTN_STRC_ITA", .Text = "Italian NTC 2008 Settings", .Tag = 3}
         Me.Separator28 = New Elegant.Ui.Separator() With {.Name = "Separator28"}
-        Me.TOG_CodesShowIndividual = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CodesShowIndividual", .Text = "CodesShowIndividual"}
+        Me.TOG_CodesShowIndividual = New Elegant.Ui.ToggleButton() With {.Name = "TOG_CodesShowIndividual", .Text = "Show Individual Codes"}
         Me.TOG_RESFEM_SOIL_DTOTAL = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM_SOIL_DTOTAL", .Text = "RESFEM SOIL DTOTAL", .Tag = 15}
         Me.Separator185 = New Elegant.Ui.Separator() With {.Name = "Separator185"}
         Me.TOG_RESFEM3D_SOIL_FAILRAT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RESFEM3D_SOIL_FAILRAT", .Text = "RESFEM3D SOIL FAILRAT", .Tag = 16}
@@ -2129,18 +2129,18 @@ Partial Class DeepMainElegant
         Me.TOG_Settle_Calc = New Elegant.Ui.ToggleButton() With {.Name = "TOG_Settle_Calc", .Text = "Settlement Calc"}
         Me.RibbonDrop_Drive = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_Drive", .Text = "Drive", .Tag = "Drive: "}
         Me.RibbonDrop_Resist = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_Resist", .Text = "Resist", .Tag = "Resist: "}
-        Me.RibbonDrop_AnalysisType = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_AnalysisType", .Text = "AnalysisType", .Tag = "AnalysisType: "}
+        Me.RibbonDrop_AnalysisType = New Elegant.Ui.SplitButton() With {.Name = "RibbonDrop_AnalysisType", .Text = "Analysis Type", .Tag = "Analysis Type: "}
         Me.LABEL_SOILCODE = New Elegant.Ui.Label() With {.Name = "LABEL_SOILCODE", .Text = "Soil code", .Tag = "Soil code: "}
         Me.RBTN_DriveFluidPressures = New Elegant.Ui.Button() With {.Name = "RBTN_DriveFluidPressures", .Text = "Fluid Pressures"}
         Me.TXT_Tieback_FS_STR = New Elegant.Ui.TextBox() With {.Name = "TXT_Tieback_FS_STR"}
         Me.btnDrawWalerBeam2 = New Elegant.Ui.ToggleButton() With {.Name = "btnDrawWalerBeam2", .Text = "Add Waler Beam"}
         Me.CHK_SoilNailTestQskin = New Elegant.Ui.CheckBox() With {.Name = "CHK_SoilNailTestQskin", .Text = "Skin Friction from Tests"}
-        Me.CHK_CalculateGEOaxial = New Elegant.Ui.CheckBox() With {.Name = "CHK_CalculateGEOaxial", .Text = "CalculateGEOaxial"}
+        Me.CHK_CalculateGEOaxial = New Elegant.Ui.CheckBox() With {.Name = "CHK_CalculateGEOaxial", .Text = "Calculate Geotechnical Axial"}
         Me.TOG_ShowGlobalAxes = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ShowGlobalAxes", .Text = "Show Global Axes"}
         Me.TOG_RES_AI_SHOW_DX_PREDICT = New Elegant.Ui.ToggleButton() With {.Name = "TOG_RES_AI_SHOW_DX_PREDICT", .Text = "RES AI SHOW DX PREDICT"}
-        Me.TOG_IGNORE_SUP_ELEMENTS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_IGNORE_SUP_ELEMENTS", .Text = "IGNORE SUP ELEMENTS"}
+        Me.TOG_IGNORE_SUP_ELEMENTS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_IGNORE_SUP_ELEMENTS", .Text = "Ignore Support Elements"}
         Me.TOG_DrawBasementWall = New Elegant.Ui.ToggleButton() With {.Name = "TOG_DrawBasementWall", .Text = "Draw Basement Wall"}
-        Me.TOG_SupportElements = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SupportElements", .Text = "SupportElements"}
+        Me.TOG_SupportElements = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SupportElements", .Text = "Support Elements"}
         Me.TOG_GEN_AI_AllDesignSections = New Elegant.Ui.ToggleButton() With {.Name = "TOG_GEN_AI_AllDesignSections", .Text = "GEN AI AllDesignSections"}
         Me.TOG_GEN_AI_CalculateDS = New Elegant.Ui.ToggleButton() With {.Name = "TOG_GEN_AI_CalculateDS", .Text = "GEN AI CalculateDS"}
         Me.TOG_UsePlasticModulusSheetPiles = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UsePlasticModulusSheetPiles", .Text = "Plastic Modulus for Sheet Piles"}
