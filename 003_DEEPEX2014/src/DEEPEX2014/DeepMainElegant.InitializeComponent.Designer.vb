@@ -89,7 +89,7 @@ Partial Class DeepMainElegant
         Me.RibbonGroupPanel_WallFriction = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel_WallFriction", .Text = "Wall friction"}
         Me.RibbonGroup_Conventional_Methods = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup_Conventional_Methods", .Text = "Conventional methods"}
         Me.RibbonGroupPanel24 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroupPanel24", .Text = "Supports and stages"}
-        Me.TXT_DeltaZ = New Elegant.Ui.TextBox() With {.Name = "TXT_DeltaZ"}
+        Me.TXT_DeltaZ = New Elegant.Ui.TextBox() With {.Name = "TXT_DeltaZ", .LabelText = "Mesh Δz", .TextEditorWidth = 50, .Size = New System.Drawing.Size(100, 20)}
         Me.LabelDummy6 = New Elegant.Ui.Label() With {.Name = "LabelDummy6", .Text = "LabelDummy6"}
         Me.Label10 = New Elegant.Ui.Label() With {.Name = "Label10", .Text = "Label10"}
         Me.Label15 = New Elegant.Ui.Label() With {.Name = "Label15", .Text = "Label15"}
@@ -728,7 +728,7 @@ Partial Class DeepMainElegant
         Me.Separator65 = New Elegant.Ui.Separator() With {.Name = "Separator65"}
         Me.btnMaterialUser = New Elegant.Ui.Button() With {.Name = "btnMaterialUser", .Text = "User Material"}
         Me.btnMaterialTimber = New Elegant.Ui.Button() With {.Name = "btnMaterialTimber", .Text = "Timber"}
-        Me.DRP_ProblemType = New Elegant.Ui.DropDown() With {.Name = "DRP_ProblemType", .Text = "ProblemType"}
+        Me.DRP_ProblemType = New Elegant.Ui.DropDown() With {.Name = "DRP_ProblemType", .Text = "Auto drive"}
         Me.PopupMenu51 = New Elegant.Ui.PopupMenu()
         Me.TOG_ProblemType_Auto = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ProblemType_Auto", .Text = "Auto drive", .Tag = -1}
         Me.TOG_ProblemType_0 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_ProblemType_0", .Text = "Facing walls", .Tag = 0}
@@ -1051,7 +1051,7 @@ Partial Class DeepMainElegant
         Me.BTN_Drive_WMATA = New Elegant.Ui.Button() With {.Name = "BTN_Drive_WMATA", .Text = "WMATA"}
         Me.Separator110 = New Elegant.Ui.Separator() With {.Name = "Separator110"}
         Me.BTN_LEM_WMATA = New Elegant.Ui.Button() With {.Name = "BTN_LEM_WMATA", .Text = "WMATA", .Tag = 4}
-        Me.MNU_UseRightWall = New Elegant.Ui.SplitButton() With {.Name = "MNU_UseRightWall", .Text = "UseRightWall"}
+        Me.MNU_UseRightWall = New Elegant.Ui.SplitButton() With {.Name = "MNU_UseRightWall", .Text = "Add right wall"}
         Me.PopupMenu70 = New Elegant.Ui.PopupMenu()
         Me.BTN_ADD_WALLRIGHT = New Elegant.Ui.Button() With {.Name = "BTN_ADD_WALLRIGHT", .Text = "Add Right Wall"}
         Me.BTN_DELETE_WALL_RIGHT = New Elegant.Ui.Button() With {.Name = "BTN_DELETE_WALL_RIGHT", .Text = "Delete Right Wall"}
