@@ -57,7 +57,7 @@ Public Class MainWindowTests
         Next
         ' each button of the drawing's toolbar switches its command on (the start registers no command
         ' for AutoDesign, and DES Support has no click handler)
-        Assert.Contains("TOOLBAR on=select,Erase,Split,Tieback,Strut,Raker,Slab,FixedSupport,Spring,Surcharge,PointLoad,AddWallSurcharge,AddWallLineLoad,DrawLine,Footing,AddBldg,Excavate,Backfill" & vbLf, Output)
+        Assert.Contains("TOOLBAR on=Select,Erase,Split,Tieback,Strut,Raker,Slab,Fixed Support,Spring,Surcharge,Surface Line Load,Wall Surcharge,Wall Line Load,Prescribed Load,Footing,Building,Excavate,Backfill" & vbLf, Output)
         ' the start's default quay wall is calculated through every stage
         Dim Def = Output.Split({vbLf}, StringSplitOptions.None).First(Function(L) L.StartsWith("DEFAULTPROJECT")).Trim()
         Dim D = Def.Split(" "c).Skip(1).Where(Function(S) S.Contains("=")).ToDictionary(Function(S) S.Split("="c)(0), Function(S) S.Split("="c)(1))
