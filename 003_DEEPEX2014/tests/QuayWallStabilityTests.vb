@@ -29,6 +29,10 @@ Public Class QuayWallStabilityTests
         End Try
         Dim R = DS.Staging(0).RT_Wal.MyResults
 
+        ' the caisson's bending capacity is a number (its rebar sets have a spacing: bars per strip
+        ' are the strip over it), so the results drawing can draw the wall moment
+        Assert.True(DS.Staging(0).Wres.RES.MultL(0, 3) > 0)
+
         ' Operating (1): sea at -5, land water at 0: the base at -39, 39 wide, takes the trapezoid
         ' (2.496 + 2.176) / 2 x 39, the tidal lag once
         Assert.Equal(91.104, R.Fuplift_water(1), 3)
