@@ -150,17 +150,34 @@ Module MainWindowRun
         CType(Item("BTN_STRC_US_LRFD"), Button).PerformClick()
         Console.WriteLine("TAGS supportmoments={0} steelcode={1}", CInt(DS.Staging(0).S(DS.StageCur).GravityWallSupportMoments),
                           MOD_3D_Project.Project3D.DesignSections(0).SteelCodeIndex)
+        ' kh 1.5 typed into the Seismic tab's Ax box, which a mouse move over the drawing leaves (twice) for the
+        ' command line; then kh 0.2
+        Ribbon.SelectedTab = Ribbon.TabPages.Cast(Of TabPage)().First(Function(P) P.Text = "Seismic")
+        Dim Ax = CType(W.Controls.Find("RTXT_EQ_Ax", True)(0), NumericUpDown)
+        Dim Command = W.Controls.Find("MTXT_Command", True).First(Function(C) C.Visible)
+        Dim Held = DS.Stages(DS.StageCur).EQ_ax
+        For Each Typed In {"1.5", "0.2"}
+            Ax.Focus()
+            Ax.Controls.OfType(Of TextBox)().First().Text = Typed
+            Command.Focus()
+            Command.Focus()
+            Console.WriteLine(String.Format(Globalization.CultureInfo.InvariantCulture, "SEISMICBOX typed={0} held={1} now={2} box={3}",
+                                            Typed, Held, DS.Stages(DS.StageCur).EQ_ax, Ax.Text))
+        Next
         AddHandler W.FormClosed, Sub() Console.WriteLine("MAINWINDOW closed")
         ' closed as its close box and File > Exit close it; each question it asks then is printed
         Closing = True
         W.Close()
     End Sub
 
-    ''' <summary>No, as a user leaving a new project without saving it (or keeping an option to the stage shown).</summary>
+    ''' <summary>No, as a user leaving a new project without saving it (or keeping an option to the stage shown); OK to a refusal.</summary>
     Private Sub AnswerSaveQuestion()
         For Each F In Application.OpenForms.Cast(Of Form)().Where(Function(M) M.Visible AndAlso M.GetType().Name = "MessageBoxForm").ToList()
             If Closing Then Console.WriteLine("CLOSINGQUESTION " & F.Text)
-            Descendants(F).OfType(Of Button)().First(Function(B) B.Text.Replace("&", "") = "No").PerformClick()
+            Dim Buttons = Descendants(F).OfType(Of Button)().ToList()
+            ' a message with OK alone: a refusal
+            If Buttons.Count = 1 Then Console.WriteLine("REFUSAL " & F.Text)
+            Buttons.First(Function(B) Buttons.Count = 1 OrElse B.Text.Replace("&", "") = "No").PerformClick()
         Next
     End Sub
 

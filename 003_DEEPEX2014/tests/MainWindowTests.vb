@@ -80,6 +80,16 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub AxOfOneGOrMoreIsRefusedWithItsReasonAndKeptFromTheStage()
+        Dim Output = Run.Value.Item1
+        ' told once with the box's title, though the next mouse move validates the box again
+        Assert.Equal({"REFUSAL Horizontal seismic coefficient Ax (kh)"}, Output.Split({vbLf}, StringSplitOptions.None).Where(Function(L) L.StartsWith("REFUSAL")).Select(Function(L) L.Trim()).ToArray())
+        ' the stage keeps its kh and the box what was typed; a kh within the range is taken
+        Assert.Contains("SEISMICBOX typed=1.5 held=0.1 now=0.1 box=1.5" & vbLf, Output)
+        Assert.Contains("SEISMICBOX typed=0.2 held=0.1 now=0.2 box=0.200" & vbLf, Output)
+    End Sub
+
+    <Fact>
     Public Sub DefaultProjectsSlopeGetsTheBishopFactorOfItsCircle()
         ' Calc All with the slope analysis of stage 1 (Operating) on: the search's one centre (0, 0)
         ' and its largest radius, 80 ft, give the critical circle, through the fill, under the

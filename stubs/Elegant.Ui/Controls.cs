@@ -262,6 +262,14 @@ namespace Elegant.Ui
             side.Place();
         }
         protected override void ScaleCore(float dx, float dy) { if (!side.Scale(dx, dy)) base.ScaleCore(dx, dy); }
+        // Mono takes the focus from the box's editor while the box is still its form's active control (a
+        // message box shown by its Validating, a leave that Validating cancelled), and NumericUpDown then
+        // took the text as its value before or against that check. Value still reads the typed text.
+        protected override void OnLostFocus(EventArgs e)
+        {
+            if ((Parent?.GetContainerControl() as WF.ContainerControl)?.ActiveControl == this) return;
+            base.OnLostFocus(e);
+        }
         public string Id { get; set; }
         public FontStyle BannerTextStyle { get; set; }
         public Image EditorImage { get; set; }

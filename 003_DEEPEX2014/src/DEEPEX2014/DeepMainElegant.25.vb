@@ -298,7 +298,7 @@ Partial Public Class DeepMainElegant
             ' cancelled validation.
             dOwn = sender.Text
             If dOwn >= 1.0 Then Throw New System.Exception(Lstr(5093))
-            If dOwn <= -1.0 Then Throw New System.Exception(Lstr(5092))
+            If dOwn <= -1.0 Then Throw New System.Exception(Lstr(5094))
             If dOwn > 0.3 Then
                 MSg = Lstr(5095) + vbNewLine
                 MSg += Lstr(5096) + vbNewLine
@@ -319,10 +319,12 @@ Partial Public Class DeepMainElegant
                 End If
             End If
 
+            RefusedSeismicText = Nothing
         Catch ex As Exception
             ' Cancelling keeps focus in the control, so the Validated handler does not run with a
             ' rejected value.
             e.Cancel = True
+            Call TellSeismicRefusal(sender, ex, Lstr(5098))
         End Try
 
     End Sub
@@ -356,10 +358,22 @@ Partial Public Class DeepMainElegant
                 End If
             End If
 
+            RefusedSeismicText = Nothing
         Catch ex As Exception
             e.Cancel = True
+            Call TellSeismicRefusal(sender, ex, Lstr(5106))
         End Try
 
+    End Sub
+
+    ' Text of the seismic box last refused. Each mouse move over the drawing focuses the command box and
+    ' validates the refused box again, so the reason is told once for each refused entry.
+    Private RefusedSeismicText As String
+
+    Private Sub TellSeismicRefusal(sender As Object, ex As Exception, Title As String)
+        If String.Equals(CStr(sender.Text), RefusedSeismicText) Then Exit Sub
+        RefusedSeismicText = sender.Text
+        MsgBox(ex.Message, MsgBoxStyle.Exclamation, Title)
     End Sub
     ' Called by a Change Value Button from the Keyboard
     Private Sub RTXT_EQ_Az_ValueChanged(sender As Object, e As EventArgs) Handles RTXT_EQ_Az.ValueChanged
