@@ -506,7 +506,7 @@ Partial Class DeepMainElegant
         Me.TOG_KaC2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_KaC2", .Text = "KaC2"}
         Me.TOG_KpC2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_KpC2", .Text = "KpC2"}
         Me.BTN_OpenDocsWeb = New Elegant.Ui.Button() With {.Name = "BTN_OpenDocsWeb", .Text = "Online Docs"}
-        Me.BTN_VisitGeologismiki = New Elegant.Ui.Button() With {.Name = "BTN_VisitGeologismiki", .Text = "Visit Geologismiki"}
+        Me.BTN_VisitGeologismiki = New Elegant.Ui.Button() With {.Name = "BTN_VisitGeologismiki", .Text = "Visit Website"}
         Me.RibbonGroup15 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup15", .Text = "Examples and manuals"}
         Me.BTN_OpenExamplesClassic = New Elegant.Ui.Button() With {.Name = "BTN_OpenExamplesClassic", .Text = "Examples"}
         Me.BTN_OpenExamplesNL = New Elegant.Ui.Button() With {.Name = "BTN_OpenExamplesNL", .Text = "Non-linear Examples"}
