@@ -382,6 +382,31 @@ Public Class FormHandlersTests
     End Sub
 
     <Fact>
+    Public Sub PrescribedLoadTypedOnTheWallLandsInTheStagesPrescribedLoads()
+        ' Prescribed Load pressed: "x z" on the wall in the command line and Enter; its form opens, OK
+        Dim f As New FormMainNew(0)
+        Dim DS = MOD_3D_Project.Project3D.DesignSections(0), Wall = DS.Staging(0).MyWall, n = DS.PrescribedLoads.Count
+        Dim z = Wall.Top - Wall.L / 4
+        DeepCommandManager.AddCommand(New DeepCommand("PushAddPrescribed", True))
+        Dim tm As New Timer With {.Interval = 100}
+        AddHandler tm.Tick, Sub()
+                                For Each w In Application.OpenForms.OfType(Of FRM_Prescribed)().Where(Function(x) x.Visible).ToList
+                                    CType(M(w, "BTNOk"), Button).PerformClick()
+                                Next
+                            End Sub
+        tm.Start()
+        CType(M(f, "MTXT_Command"), Control).Text = Wall.X & " " & z
+        GetType(FormMainNew).GetMethod("MTXT_COMMAND_KD", BF).Invoke(f, {M(f, "MTXT_Command"), New KeyEventArgs(Keys.Enter)})
+        tm.Dispose()
+        f.Dispose()
+        Assert.Equal(n + 1, DS.PrescribedLoads.Count)
+        Assert.Equal(Wall.X + Wall.W / 2, DS.PrescribedLoads(n).X)
+        Assert.Equal(z, DS.PrescribedLoads(n).Z)
+        Assert.True(DS.PrescribedLoads(n).IsActive(DS.StageCur))
+        Assert.False(DeepCommandManager.IsActive("PushAddPrescribed"))
+    End Sub
+
+    <Fact>
     Public Sub TheDeleteKeyOverALineLoadErasesItAsEraseDoes()
         Dim f As New FormMainNew(0)
         Dim LL = MOD_3D_Project.Project3D.DesignSections(0).LineLoads

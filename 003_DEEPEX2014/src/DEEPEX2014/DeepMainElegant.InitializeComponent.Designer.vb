@@ -769,11 +769,11 @@ Partial Class DeepMainElegant
         Me.GRB_LowerViewDraw = New System.Windows.Forms.GroupBox() With {.Name = "GRB_LowerViewDraw", .Text = "LowerViewDraw", .Location = New System.Drawing.Point(3, 3)}
         Me.TAB_TREEVIEW = New System.Windows.Forms.TabPage() With {.Name = "TAB_TREEVIEW", .Text = "TAB TREEVIEW"}
         Me.ToolStrip2 = New System.Windows.Forms.ToolStrip() With {.Name = "ToolStrip2"}
-        Me.Tool_select2 = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_select2", .Text = "select2", .CheckOnClick = True}
+        Me.Tool_select2 = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_select2", .Text = "Select", .CheckOnClick = True}
         Me.Tool_Erase2 = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Erase2", .Text = "Erase2", .CheckOnClick = True}
-        Me.Tool_Split2 = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Split2", .Text = "Split2", .CheckOnClick = True}
-        Me.Tool_Excavate2 = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Excavate2", .Text = "Excavate2", .CheckOnClick = True}
-        Me.Tool_Backfill2 = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Backfill2", .Text = "Backfill2", .CheckOnClick = True}
+        Me.Tool_Split2 = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Split2", .Text = "Split", .CheckOnClick = True}
+        Me.Tool_Excavate2 = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Excavate2", .Text = "Excavate", .CheckOnClick = True}
+        Me.Tool_Backfill2 = New System.Windows.Forms.ToolStripButton() With {.Name = "Tool_Backfill2", .Text = "Backfill", .CheckOnClick = True}
         Me.ButtonGroup9 = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroup9"}
         Me.CNTM_WallOptions = New Elegant.Ui.ContextMenu()
         Me.btn_Draw_Wall_Element_Left = New Elegant.Ui.Button() With {.Name = "btn_Draw_Wall_Element_Left", .Text = "Draw Wall Element Left"}
@@ -2289,7 +2289,9 @@ Partial Class DeepMainElegant
         Me.GRB_BatchOptions.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_PerformBatchTesting, Me.BTN_CompareBatchFiles, Me.btn_save_xml, Me.btnTestXMLopen, Me.BTN_PerformBatchTestingWithSave, Me.BTN_BatchForm})
         Me._PanelMain.Controls.AddRange(New System.Windows.Forms.Control() {Me.SplitContainerMain})
         Me.SplitContainerMain.Panel1.Controls.AddRange(New System.Windows.Forms.Control() {Me.TREE_ALL, Me.ToolStrip1})
-        Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Tool_select, Me.Tool_Erase, Me.Tool_Split, Me.Tool_Tieback, Me.Tool_Strut, Me.Tool_Raker, Me.Tool_Slab, Me.Tool_FixedSupport, Me.Tool_Spring, Me.Tool_Surcharge, Me.Tool_PointLoad, Me.Tool_AddWallSurcharge, Me.Tool_AddWallLineLoad, Me.Tool_DrawLine, Me.Tool_Footing, Me.Tool_AddBldg, Me.Tool_Excavate, Me.Tool_Backfill, Me.Tool_AutoDesign, Me.Tool_DES_Support})
+        Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Tool_select2, Me.Tool_Erase, Me.Tool_Split2, Me.Tool_Tieback, Me.Tool_Strut, Me.Tool_Raker, Me.Tool_Slab, Me.Tool_FixedSupport, Me.Tool_Spring, Me.Tool_Surcharge, Me.Tool_PointLoad, Me.Tool_AddWallSurcharge, Me.Tool_AddWallLineLoad, Me.Tool_DrawLine, Me.Tool_Footing, Me.Tool_AddBldg, Me.Tool_Excavate2, Me.Tool_Backfill2, Me.Tool_AutoDesign, Me.Tool_DES_Support})
+        ' Erase is registered with the ribbon's Erase toggle (Tool_Erase3) alone: the toolbar's Erase shows its state
+        AddHandler Me.Tool_Erase3.PressedChanged, Sub() Me.Tool_Erase.Checked = Me.Tool_Erase3.Pressed
         Me.SplitContainerMain.Panel2.Controls.AddRange(New System.Windows.Forms.Control() {Me.SplitContainerCenter})
         Me.SplitContainerCenter.Panel1.Controls.AddRange(New System.Windows.Forms.Control() {Me.TabControlDesignSection})
         Me.ApplicationMenu1.Items.AddRange(New System.Windows.Forms.Control() {Me.ButtonNew, Me.ButtonOpen, Me.ButtonSave, Me.ButtonImport, Me.ButtonPrint})
@@ -2354,7 +2356,7 @@ Partial Class DeepMainElegant
         Me.TabGeneral.TabPages.AddRange(New System.Windows.Forms.TabPage() {Me.TabPage1, Me.TAB_TREEVIEW, Me.Tab3D})
         Me.TabPage1.Controls.AddRange(New System.Windows.Forms.Control() {Me.GRB_LowerViewDraw})
         Me.TAB_TREEVIEW.Controls.AddRange(New System.Windows.Forms.Control() {Me.ToolStrip2, Me.GRB_Locale})
-        Me.ToolStrip2.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Tool_select2, Me.Tool_Erase2, Me.Tool_Split2, Me.Tool_Excavate2, Me.Tool_Backfill2, Me.MNU_AddNewLinkedSectionToolStripMenuItem})
+        Me.ToolStrip2.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Tool_select, Me.Tool_Erase2, Me.Tool_Split, Me.Tool_Excavate, Me.Tool_Backfill, Me.MNU_AddNewLinkedSectionToolStripMenuItem})
         Me.CNTM_WallOptions.Items.AddRange(New System.Windows.Forms.Control() {Me.btn_Draw_Wall_Element_Left, Me.btn_Draw_Wall_Element_Right})
         Me.PopupMenu58.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_AddLeftWallBeam})
         Me.PopupMenu59.Items.AddRange(New System.Windows.Forms.Control() {Me.TOG_AddRightWallbeam, Me.Separator1})

@@ -1468,6 +1468,30 @@ Jump1:
 
                     End If
                 End If
+            ElseIf DeepCommandManager.IsActive("PushAddPrescribed") Then
+                ' One point on a wall: the load is added there as the project tree adds one (on the
+                ' wall's centreline, from the current stage on), then its form opens.
+                s = MTXT_Command.Text
+                Sf = " "
+                Recogned = TEXT_ToCoordinates(s, xClick, zClick, Degrees, Sf, False, True)
+                If Recogned Then
+                    Xcur = xClick
+                    Zcur = zClick
+                    nWINDEX = DetectWall(MOD_3D_Project.Project3D.DesignSections(d), Xcur, Zcur, True, True, S_i)
+                    If nWINDEX >= 0 Then
+                        X1 = MOD_3D_Project.Project3D.DesignSections(d).Staging(nWINDEX).MyWall.X + MOD_3D_Project.Project3D.DesignSections(d).Staging(nWINDEX).MyWall.W / 2.0
+                        PrescribedLoad.Add_PrescribedLoad(MOD_3D_Project.Project3D.DesignSections(d).PrescribedLoads, 0, X1, 0, Zcur, nWINDEX, 1, S_i, MOD_3D_Project.Project3D.DesignSections(d).GetNumberOfStages())
+                        n = MOD_3D_Project.Project3D.DesignSections(d).PrescribedLoads.Count - 1
+                        SkipKeyPressEvent = True
+                        Dim PrescribedFrm As New FRM_Prescribed(n, S_i, nWINDEX, Zcur, d)
+                        ClickIs = 0
+                        UseRecalculate = True
+                        DeepCommandManager.ResetAllCommand()
+                        UpdateTreeAll = True
+                        UpdateTreeItem = 0
+                        UpdateGenTreeNow = True
+                    End If
+                End If
             ElseIf DeepCommandManager.IsActive("PushAddTieback") Then
 
 

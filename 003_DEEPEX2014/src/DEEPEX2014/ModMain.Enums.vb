@@ -49,7 +49,8 @@ Partial Module ModMain
         SWCCIntersection
     End Enum
     Public Enum enum_PrescribedDirection
-        HORIZONTAL_DISPLACEMENT
+        ' PrescribedLoad.iDIR: 1 displacement, 2 rotation, 3 moment
+        HORIZONTAL_DISPLACEMENT = 1
         ROTATIONAL_DISPLACEMENT
         BENDING_MOMENT
     End Enum
