@@ -150,19 +150,22 @@ Module MainWindowRun
         CType(Item("BTN_STRC_US_LRFD"), Button).PerformClick()
         Console.WriteLine("TAGS supportmoments={0} steelcode={1}", CInt(DS.Staging(0).S(DS.StageCur).GravityWallSupportMoments),
                           MOD_3D_Project.Project3D.DesignSections(0).SteelCodeIndex)
-        ' kh 1.5 typed into the Seismic tab's Ax box, which a mouse move over the drawing leaves (twice) for the
-        ' command line; then kh 0.2
+        ' typed into the Seismic tab's Ax and Az boxes and left with Tab, as a user does: kh 1.5 (refused; then a
+        ' mouse move over the drawing leaves the box (twice) for the command line), 0.35 (Yes to 0.4 g), 0 (one
+        ' key); kv -1.2 (refused), 0
         Ribbon.SelectedTab = Ribbon.TabPages.Cast(Of TabPage)().First(Function(P) P.Text = "Seismic")
-        Dim Ax = CType(W.Controls.Find("RTXT_EQ_Ax", True)(0), NumericUpDown)
         Dim Command = W.Controls.Find("MTXT_Command", True).First(Function(C) C.Visible)
-        Dim Held = DS.Stages(DS.StageCur).EQ_ax
-        For Each Typed In {"1.5", "0.2"}
-            Ax.Focus()
-            Ax.Controls.OfType(Of TextBox)().First().Text = Typed
-            Command.Focus()
-            Command.Focus()
-            Console.WriteLine(String.Format(Globalization.CultureInfo.InvariantCulture, "SEISMICBOX typed={0} held={1} now={2} box={3}",
-                                            Typed, Held, DS.Stages(DS.StageCur).EQ_ax, Ax.Text))
+        Console.WriteLine(String.Format(Globalization.CultureInfo.InvariantCulture, "SEISMICBOX held ax={0} az={1}", DS.Stages(DS.StageCur).EQ_ax, DS.Stages(DS.StageCur).EQ_ay))
+        For Each Entry In {"RTXT_EQ_Ax 1.5", "RTXT_EQ_Ax 0.35", "RTXT_EQ_Ax 0", "RTXT_EQ_Az -1.2", "RTXT_EQ_Az 0"}
+            Dim Box = CType(W.Controls.Find(Entry.Split(" "c)(0), True)(0), NumericUpDown)
+            Dim Edit = Box.Controls.OfType(Of TextBox)().First()
+            Box.Focus()
+            Edit.Text = Entry.Split(" "c)(1)
+            ' the Tab key as the box's editor takes it from the key's message
+            GetType(Control).GetMethod("ProcessDialogKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Edit, {Keys.Tab})
+            If Entry.EndsWith("1.5") Then Command.Focus() : Command.Focus()
+            Console.WriteLine(String.Format(Globalization.CultureInfo.InvariantCulture, "SEISMICBOX {0} ax={1} az={2} box={3}",
+                                            Entry, DS.Stages(DS.StageCur).EQ_ax, DS.Stages(DS.StageCur).EQ_ay, Box.Text))
         Next
         AddHandler W.FormClosed, Sub() Console.WriteLine("MAINWINDOW closed")
         ' closed as its close box and File > Exit close it; each question it asks then is printed
@@ -170,14 +173,14 @@ Module MainWindowRun
         W.Close()
     End Sub
 
-    ''' <summary>No, as a user leaving a new project without saving it (or keeping an option to the stage shown); OK to a refusal.</summary>
+    ''' <summary>No, as a user leaving a new project without saving it (or keeping an option to the stage shown); OK to a refusal; Yes to a kh of 0.4 g.</summary>
     Private Sub AnswerSaveQuestion()
         For Each F In Application.OpenForms.Cast(Of Form)().Where(Function(M) M.Visible AndAlso M.GetType().Name = "MessageBoxForm").ToList()
             If Closing Then Console.WriteLine("CLOSINGQUESTION " & F.Text)
             Dim Buttons = Descendants(F).OfType(Of Button)().ToList()
             ' a message with OK alone: a refusal
             If Buttons.Count = 1 Then Console.WriteLine("REFUSAL " & F.Text)
-            Buttons.First(Function(B) Buttons.Count = 1 OrElse B.Text.Replace("&", "") = "No").PerformClick()
+            Buttons.First(Function(B) Buttons.Count = 1 OrElse B.Text.Replace("&", "") = If(F.Text.StartsWith("Horizontal seismic"), "Yes", "No")).PerformClick()
         Next
     End Sub
 

@@ -80,13 +80,16 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub AxOfOneGOrMoreIsRefusedWithItsReasonAndKeptFromTheStage()
+    Public Sub SeismicBoxLeftWithTabStoresWhatItTakesAndKeepsWhatItRefusesFromTheStage()
         Dim Output = Run.Value.Item1
-        ' told once with the box's title, though the next mouse move validates the box again
-        Assert.Equal({"REFUSAL Horizontal seismic coefficient Ax (kh)"}, Output.Split({vbLf}, StringSplitOptions.None).Where(Function(L) L.StartsWith("REFUSAL")).Select(Function(L) L.Trim()).ToArray())
-        ' the stage keeps its kh and the box what was typed; a kh within the range is taken
-        Assert.Contains("SEISMICBOX typed=1.5 held=0.1 now=0.1 box=1.5" & vbLf, Output)
-        Assert.Contains("SEISMICBOX typed=0.2 held=0.1 now=0.2 box=0.200" & vbLf, Output)
+        Dim Lines = Output.Split({vbLf}, StringSplitOptions.None).Select(Function(L) L.Trim())
+        ' each refusal told once with the box's title, though the next mouse move validates the box again
+        Assert.Equal({"REFUSAL Horizontal seismic coefficient Ax (kh)", "REFUSAL Vertical seismic coefficient Az"}, Lines.Where(Function(L) L.StartsWith("REFUSAL")).ToArray())
+        ' a refused kh or kv stays out of the stage (the box keeps what was typed); Yes to 0.4 g stores 0.4; a 0
+        ' typed (one key) is taken
+        Assert.Equal({"SEISMICBOX held ax=0.1 az=0", "SEISMICBOX RTXT_EQ_Ax 1.5 ax=0.1 az=0 box=1.5", "SEISMICBOX RTXT_EQ_Ax 0.35 ax=0.4 az=0 box=0.400",
+                      "SEISMICBOX RTXT_EQ_Ax 0 ax=0 az=0 box=0.000", "SEISMICBOX RTXT_EQ_Az -1.2 ax=0 az=0 box=-1.2", "SEISMICBOX RTXT_EQ_Az 0 ax=0 az=0 box=0.000"},
+                     Lines.Where(Function(L) L.StartsWith("SEISMICBOX")).ToArray())
     End Sub
 
     <Fact>

@@ -263,13 +263,23 @@ namespace Elegant.Ui
         }
         protected override void ScaleCore(float dx, float dy) { if (!side.Scale(dx, dy)) base.ScaleCore(dx, dy); }
         // Mono takes the focus from the box's editor while the box is still its form's active control (a
-        // message box shown by its Validating, a leave that Validating cancelled), and NumericUpDown then
-        // took the text as its value before or against that check. Value still reads the typed text.
+        // leave that Validating cancelled) or while its Validating runs (a message box it shows; on Tab the
+        // next control is already active), and NumericUpDown then took the text as its value before or
+        // against that check. Value still reads the typed text.
+        bool validating;
+        protected override void OnValidating(System.ComponentModel.CancelEventArgs e)
+        {
+            validating = true;
+            try { base.OnValidating(e); } finally { validating = false; }
+        }
         protected override void OnLostFocus(EventArgs e)
         {
-            if ((Parent?.GetContainerControl() as WF.ContainerControl)?.ActiveControl == this) return;
+            if (validating || (Parent?.GetContainerControl() as WF.ContainerControl)?.ActiveControl == this) return;
             base.OnLostFocus(e);
         }
+        // Mono's UpdateEditText leaves ChangingText set when the text it writes is the one shown, and the
+        // next change of the text (one key typed, a Text set by code) was then not taken as an edit.
+        protected override void UpdateEditText() { base.UpdateEditText(); ChangingText = false; }
         public string Id { get; set; }
         public FontStyle BannerTextStyle { get; set; }
         public Image EditorImage { get; set; }
