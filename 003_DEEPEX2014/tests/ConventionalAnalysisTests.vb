@@ -68,6 +68,45 @@ Public Class ConventionalAnalysisTests
         Assert.InRange(R.SpRI(j).Sp(0) / R.SvR(j, 0), hand * 0.999, hand * 1.001)
     End Sub
     <Fact>
+    Public Sub KaMultiplierPassiveSlopeAndKpDividedOpenTheirFormsAndGiveTheHandMoments()
+        ' File > New's dry sand (120 pcf, phi 30: Ka 1/3, Kp 3) cut 12 ft in a second stage; each
+        ' Conventional-tab command sets the stage's method through the command center, and the Drive /
+        ' Resist button's body opens the method's form when the stage holds the code it compares with
+        Dim DS = NewSection()
+        DeepCommandCenter.AddStageDS(DS, Project3D)
+        DeepCommandCenter.ExcavateRight(DS, 12.0, 1, Project3D)
+        Dim ST = DS.Staging(0).S(1)
+        ST.BaseWallIsActive = True
+        ST.Water.Z = -100 : ST.Water.Zexc = -100
+        Dim Command = Sub(nB As Integer) DeepCommandCenters.Update_Calc_CommandNewDS(DS, 1, nB, True, 0, False, False, 0, 0)
+        Dim Moment = Function() As Double
+                         CalcAll(DS)
+                         Return Math.Max(Math.Abs(DS.Staging(0).Wres.RES.MmaxP), Math.Abs(DS.Staging(0).Wres.RES.MmaxN))
+                     End Function
+        ' free cantilever: the moment at the depth z below the cut where the active push on 12 + z
+        ' equals the passive resistance on z
+        Dim Hand = Function(Ka As Double, Kp As Double) As Double
+                       Dim z = 12 * Math.Sqrt(Ka) / (Math.Sqrt(Kp) - Math.Sqrt(Ka))
+                       Return 0.12 / 6 * (Ka * (12 + z) ^ 3 - Kp * z ^ 3)
+                   End Function
+        ' Ka Multiplier: the LF form ("Driving from ka x LF"), LF 1.2 given
+        Command(75)
+        Assert.Equal(CInt(uc_DriveResistList.DriveMethods.DriveMode_SelberHamp), ST.Drive_PressureMethod)
+        ST.Drive_Ka_Mult = 1.2
+        Assert.InRange(Moment(), Hand(1.2 / 3, 3) * 0.997, Hand(1.2 / 3, 3) * 1.003)
+        ' Ka again, Passive Slope: its options form, a slope of 0.24 k/ft3 given
+        Command(0)
+        Command(62)
+        Assert.Equal(CInt(uc_DriveResistList.ResistMethods.DriveMode_ManualEAB), ST.Resist_PressureMethod)
+        ST.RES_PassiveSlopeSettings.PassiveSlope = 0.24
+        ST.RES_PassiveSlopeSettings.PassiveSlopeBelowGWT = 0.24
+        Assert.InRange(Moment(), Hand(1 / 3, 2) * 0.997, Hand(1 / 3, 2) * 1.003)
+        ' Kp Divided: Kp / the FS the stage shows
+        Command(11)
+        Assert.Equal(LEMmethods.Resist_KpMult, ST.Resist_PressureMethod)
+        Assert.InRange(Moment(), Hand(1 / 3, 3 / ST.Resist_KpDIV) * 0.997, Hand(1 / 3, 3 / ST.Resist_KpDIV) * 1.003)
+    End Sub
+    <Fact>
     Public Sub SlurryTrenchPanelHoldsAboveTheWaterTable()
         ' File > New's project (ft, kips; sand phi 30, 120 pcf, K0 0.5) with the water 10 ft below the
         ' trench top; the trench dialog's new case (50 ft deep, slurry 70 pcf 2 ft down, panel 18 ft,

@@ -229,8 +229,6 @@ Public Class FRM_CustomPressures
         SLDATA.Columns.Add(column1)
         SLDATA.Columns.Add(column2)
 
-        DGR.DataSource = SLDATA
-
 
         ' Staging(0) holds the left wall and Staging(1) the right wall. Any other nW leaves the
         ' table empty.
@@ -286,6 +284,8 @@ Public Class FRM_CustomPressures
         End If
 
         SLDATA.EndLoadData()
+        ' Bound once the rows are in: Mono's grid doesn't see rows added in load mode after binding.
+        DGR.DataSource = SLDATA
 
         ' This selects the first row, and the cell position fields start at 0,0.
         DGR.Select(0)
@@ -332,8 +332,6 @@ Public Class FRM_CustomPressures
 
         SLDATA.Columns.Add(column1)
         SLDATA.Columns.Add(column2)
-
-        DGR.DataSource = SLDATA
 
 
         If nW = 0 Then
@@ -382,6 +380,8 @@ Public Class FRM_CustomPressures
         End If
 
         SLDATA.EndLoadData()
+        ' Bound once the rows are in: Mono's grid doesn't see rows added in load mode after binding.
+        DGR.DataSource = SLDATA
 
         DGR.Select(0)
         MyCellX = 0
@@ -410,8 +410,6 @@ Public Class FRM_CustomPressures
 
         SLDATA.Columns.Add(column1)
         SLDATA.Columns.Add(column2)
-
-        DGR.DataSource = SLDATA
 
         If nW = 0 Then
             Try
@@ -461,6 +459,8 @@ Public Class FRM_CustomPressures
         End If
 
         SLDATA.EndLoadData()
+        ' Bound once the rows are in: Mono's grid doesn't see rows added in load mode after binding.
+        DGR.DataSource = SLDATA
 
         DGR.Select(0)
         MyCellX = 0

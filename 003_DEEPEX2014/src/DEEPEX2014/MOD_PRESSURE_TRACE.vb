@@ -63,7 +63,7 @@ Partial Public Class uc_DriveResistList
         Drive_Clayhs = 103
         Drive_UserLoads = 104
         Drive_Vammen = 105
-        DriveMode_SelberHamp = 106
+        DriveMode_SelberHamp = 9
         DriveMode_ManualEAB = 107
         DriveMode_GW_FromFile = 108
         DriveMode_RifluxSmall = 109
@@ -75,7 +75,7 @@ Partial Public Class uc_DriveResistList
         Resist_Meyersof = 101
         Resist_Clayhs = 102
         Resist_Brinch_Hansen = 103
-        DriveMode_ManualEAB = 107
+        DriveMode_ManualEAB = 5
     End Enum
 End Class
 End Namespace

@@ -105,7 +105,7 @@ Partial Public Class DeepCommandCenters
                             Case 10
                                 DS.Staging(i).S(iC).Resist_PressureMethod = PressureMethods.ConsolidationPressures
                             Case 11
-                                DS.Staging(i).S(iC).Resist_PressureMethod = PressureMethods.Standard
+                                DS.Staging(i).S(iC).Resist_PressureMethod = LEMmethods.Resist_KpMult
                         End Select
                     End If
                     If nB = 61 Then DS.Staging(i).S(iC).Resist_PressureMethod = PressureMethods.CapeResist

@@ -3,8 +3,7 @@ Namespace DEEPEX2014
 Partial Module MOD_DeepCommandCenter
     ' Stage drive/resist pressure codes (MOD_Stages Drive_/Resist_ constants) that each menu command sets:
     ' Ka/at rest 0, Ko/Kp 1, Peck/custom Ko 2, trapezoid 3, user 4, two-step 5, FHWA 6, adaptive
-    ' apparent 7, Ka factor 9, two-step user 12; resist user Kp 4, passive slope 5. The Kp-factor
-    ' command (Resist_KpMult 3) shares Standard with the FHWA command.
+    ' apparent 7, Ka factor 9, two-step user 12; resist user Kp 4, passive slope 5.
     Public Enum PressureMethods
         Rankine = 0
         Coulomb = 1
