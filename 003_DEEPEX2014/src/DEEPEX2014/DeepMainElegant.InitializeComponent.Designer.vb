@@ -8,6 +8,11 @@
 Namespace DEEPEX2014
 Partial Class DeepMainElegant
 
+    ' A wall's friction box stands beside its Wall δ drop-down, which names it (the program clears the box's own label,
+    ' DeepMainElegant.21.vb).
+    Friend WithEvents ButtonGroup_Wall1_D As Elegant.Ui.ButtonGroup
+    Friend WithEvents ButtonGroup_Wall2_D As Elegant.Ui.ButtonGroup
+
     <System.Diagnostics.DebuggerStepThrough()>
     Private Sub InitializeComponent()
         Me.SuspendLayout()
@@ -80,7 +85,7 @@ Partial Class DeepMainElegant
         Me.RibbonDrop_EQ_Method = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_EQ_Method", .Text = "Method", .Tag = "Method: "}
         Me.RibbonButton6 = New Elegant.Ui.ToggleButton() With {.Name = "RibbonButton6", .Text = "Seismic Effects"}
         Me.CHK_EQ_FromHexc = New Elegant.Ui.CheckBox() With {.Name = "CHK_EQ_FromHexc", .Text = "From Excavation Height"}
-        Me.RTXT_EQ_B = New Elegant.Ui.TextBox() With {.Name = "RTXT_EQ_B"}
+        Me.RTXT_EQ_B = New Elegant.Ui.TextBox() With {.Name = "RTXT_EQ_B", .LabelText = "Semirigid multiplier B", .TextEditorWidth = 50, .Size = New System.Drawing.Size(175, 20)}
         Me.RBTN_EQ_PAR_Water = New Elegant.Ui.DropDown() With {.Name = "RBTN_EQ_PAR_Water", .Text = "Water", .Tag = "Water: "}
         Me.RBTN_EQ_EditParatie = New Elegant.Ui.Button() With {.Name = "RBTN_EQ_EditParatie", .Text = "Edit Non-linear Seismic"}
         Me.RibbonGroup28 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup28", .Text = "Passive pressures"}
@@ -94,15 +99,17 @@ Partial Class DeepMainElegant
         Me.Label10 = New Elegant.Ui.Label() With {.Name = "Label10", .Text = "Label10"}
         Me.Label15 = New Elegant.Ui.Label() With {.Name = "Label15", .Text = "Label15"}
         Me.Separator5 = New Elegant.Ui.Separator() With {.Name = "Separator5"}
+        Me.ButtonGroup_Wall1_D = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroup_Wall1_D"}
         Me.RibbonDrop_Wall1_D = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_Wall1_D", .Text = "Wall 1 δ"}
         Me.RibbonDrop_Drive_FrictionMode = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_Drive_FrictionMode", .Text = "Drive", .Tag = "Drive: "}
         Me.RibbonDrop_RES_FrictionMode = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_RES_FrictionMode", .Text = "Resist", .Tag = "Resist: "}
-        Me.RTXT_Wall1_D = New Elegant.Ui.TextBox() With {.Name = "RTXT_Wall1_D"}
+        Me.RTXT_Wall1_D = New Elegant.Ui.TextBox() With {.Name = "RTXT_Wall1_D", .Size = New System.Drawing.Size(60, 20)}
         Me.Separator4 = New Elegant.Ui.Separator() With {.Name = "Separator4"}
+        Me.ButtonGroup_Wall2_D = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroup_Wall2_D"}
         Me.RibbonDrop_Wall2_D = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_Wall2_D", .Text = "Wall 2 δ"}
         Me.RibbonDrop_Drive_FrictionMode2 = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_Drive_FrictionMode2", .Text = "Drive", .Tag = "Drive: "}
         Me.RibbonDrop_RES_FrictionMode2 = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_RES_FrictionMode2", .Text = "Resist", .Tag = "Resist: "}
-        Me.RTXT_Wall2_D = New Elegant.Ui.TextBox() With {.Name = "RTXT_Wall2_D"}
+        Me.RTXT_Wall2_D = New Elegant.Ui.TextBox() With {.Name = "RTXT_Wall2_D", .Size = New System.Drawing.Size(60, 20)}
         Me.RibbonDrop_SupportModel = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_SupportModel", .Text = "Support Model", .Tag = "Support Model: "}
         Me.RibbonDropDown_Cantilever = New Elegant.Ui.DropDown() With {.Name = "RibbonDropDown_Cantilever", .Text = "Cantilever", .Tag = "Cantilever: "}
         Me.RBTN_StageMethods = New Elegant.Ui.Button() With {.Name = "RBTN_StageMethods", .Text = "Stage Methods"}
@@ -168,8 +175,8 @@ Partial Class DeepMainElegant
         Me.CHK_Optimize_Supports = New Elegant.Ui.CheckBox() With {.Name = "CHK_Optimize_Supports", .Text = "Optimize Supports"}
         Me.CHK_Optimize_Wall = New Elegant.Ui.CheckBox() With {.Name = "CHK_Optimize_Wall", .Text = "Optimize Wall"}
         Me.CHK_Toe_AutoDesign = New Elegant.Ui.CheckBox() With {.Name = "CHK_Toe_AutoDesign", .Text = "Toe Auto Design"}
-        Me.TXT_ToeMinFS = New Elegant.Ui.TextBox() With {.Name = "TXT_ToeMinFS"}
-        Me.RTXT_TOE_DL = New Elegant.Ui.TextBox() With {.Name = "RTXT_TOE_DL"}
+        Me.TXT_ToeMinFS = New Elegant.Ui.TextBox() With {.Name = "TXT_ToeMinFS", .LabelText = "Req. FS", .TextEditorWidth = 50, .Size = New System.Drawing.Size(100, 20)}
+        Me.RTXT_TOE_DL = New Elegant.Ui.TextBox() With {.Name = "RTXT_TOE_DL", .LabelText = "DL", .TextEditorWidth = 50, .Size = New System.Drawing.Size(100, 20)}
         Me.RibbonGroup61 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup61", .Text = "Grid and snap"}
         Me.btnGRID = New Elegant.Ui.ToggleButton() With {.Name = "btnGRID", .Text = "Grid"}
         Me.btnAxesOnOff = New Elegant.Ui.ToggleButton() With {.Name = "btnAxesOnOff", .Text = "Axes On/Off"}
@@ -203,14 +210,14 @@ Partial Class DeepMainElegant
         Me.RBTN_StageTimes = New Elegant.Ui.Button() With {.Name = "RBTN_StageTimes", .Text = "Stage Times"}
         Me.RBTN_Expenses = New Elegant.Ui.Button() With {.Name = "RBTN_Expenses", .Text = "Expenses"}
         Me.ListBoringDS = New Elegant.Ui.ComboBox() With {.Name = "ListBoringDS"}
-        Me.RTXT_SurfaceEL_EL = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_SurfaceEL_EL", .DecimalPlaces = 3}
-        Me.RTXT_SurfaceEL_Center = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_SurfaceEL_Center", .DecimalPlaces = 3}
-        Me.RTXT_SurfaceEL_R = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_SurfaceEL_R", .DecimalPlaces = 3}
+        Me.RTXT_SurfaceEL_EL = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_SurfaceEL_EL", .LabelText = "Left", .TextEditorWidth = 65, .Size = New System.Drawing.Size(110, 20), .DecimalPlaces = 3}
+        Me.RTXT_SurfaceEL_Center = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_SurfaceEL_Center", .LabelText = "Center", .TextEditorWidth = 65, .Size = New System.Drawing.Size(110, 20), .DecimalPlaces = 3}
+        Me.RTXT_SurfaceEL_R = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_SurfaceEL_R", .LabelText = "Right", .TextEditorWidth = 65, .Size = New System.Drawing.Size(110, 20), .DecimalPlaces = 3}
         Me.Separator6 = New Elegant.Ui.Separator() With {.Name = "Separator6"}
         Me.RibbonDrop_SurfaceOptions = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_SurfaceOptions", .Text = "Surface Options"}
-        Me.RTXT_Water_Left = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_Water_Left", .DecimalPlaces = 3}
-        Me.RTXT_Water_Center = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_Water_Center", .DecimalPlaces = 3}
-        Me.RTXT_Water_Right = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_Water_Right", .DecimalPlaces = 3}
+        Me.RTXT_Water_Left = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_Water_Left", .LabelText = "Left", .TextEditorWidth = 65, .Size = New System.Drawing.Size(110, 20), .DecimalPlaces = 3}
+        Me.RTXT_Water_Center = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_Water_Center", .LabelText = "Center", .TextEditorWidth = 65, .Size = New System.Drawing.Size(110, 20), .DecimalPlaces = 3}
+        Me.RTXT_Water_Right = New Elegant.Ui.NumericUpDown() With {.Name = "RTXT_Water_Right", .LabelText = "Right", .TextEditorWidth = 65, .Size = New System.Drawing.Size(110, 20), .DecimalPlaces = 3}
         Me.BTN_Stage_Add = New Elegant.Ui.Button() With {.Name = "BTN_Stage_Add", .Text = "Add Stage"}
         Me.Label1 = New Elegant.Ui.Label() With {.Name = "Label1", .Text = "Water EL"}
         Me.RibbonDrop_DrainedMode = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_DrainedMode", .Text = "Drained", .Tag = "Drained: "}
@@ -2183,8 +2190,10 @@ Partial Class DeepMainElegant
         Me.RibbonGroup_ACT.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_CloseProgram})
         Me.RibbonGroupPanel25.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnSoilTypes2, Me.RBTN_EditBoring2, Me.BTN_SoilChangeCommands, Me.RBTN_StatisticalSoilParam, Me.CHK_UseSoilBond, Me.SPL_BORING_SHOW})
         Me.RibbonGroupPanel32.Controls.AddRange(New System.Windows.Forms.Control() {Me.editEditWall1, Me.btnEditWall2B, Me.DropDown2, Me.BTN_STR_MatChange2, Me.MNU_UseRightWall, Me.TOG_NoWalls, Me.TOG_DrawBasementWall})
-        Me.RibbonGroupPanel19.Controls.AddRange(New System.Windows.Forms.Control() {Me.RTXT_SurfaceEL_EL, Me.RTXT_SurfaceEL_Center, Me.RTXT_SurfaceEL_R, Me.Separator6, Me.RibbonDrop_SurfaceOptions, Me.Label2, Me.LAB_CenterEL, Me.Label8})
-        Me.RibbonGroupPanel7.Controls.AddRange(New System.Windows.Forms.Control() {Me.RTXT_Water_Left, Me.RTXT_Water_Center, Me.RTXT_Water_Right, Me.RibbonDrop_WaterMode, Me.RibbonDrop_DrainedMode, Me.btnWater, Me.LAB_W_L, Me.LAB_W_C, Me.LAB_W_R, Me.Label1})
+        ' The ground and water boxes carry their own labels (LabelText, shown and hidden with the box); the free labels
+        ' Label2, LAB_CenterEL, Label8, LAB_W_L, LAB_W_C, LAB_W_R and Label1 stood in columns of their own, away from them.
+        Me.RibbonGroupPanel19.Controls.AddRange(New System.Windows.Forms.Control() {Me.RTXT_SurfaceEL_EL, Me.RTXT_SurfaceEL_Center, Me.RTXT_SurfaceEL_R, Me.Separator6, Me.RibbonDrop_SurfaceOptions})
+        Me.RibbonGroupPanel7.Controls.AddRange(New System.Windows.Forms.Control() {Me.RTXT_Water_Left, Me.RTXT_Water_Center, Me.RTXT_Water_Right, Me.RibbonDrop_WaterMode, Me.RibbonDrop_DrainedMode, Me.btnWater})
         Me.RibbonGroup22.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_ImportDXF, Me.BTN_CPT})
         Me.RibbonGroup16.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnAddStripSurcharge2, Me.btnAddSurfaceLineLoad, Me.btnAddWallSurcharge2, Me.btnAddWallLineLoad2, Me.btnDrawMoment2, Me.btnAddPrescribed2, Me.Separator75, Me.btnAddBuilding2, Me.btnDrawFooting2, Me.btnAdd3Dsurcharge, Me.Separator77, Me.SeparatorLoadAdvanced, Me.RBTN_ElasticLoadOoptions2, Me.DRP_Loads, Me.TOG_ADD_TRAIN_LOAD})
         Me.RibbonGroup8.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnAddTieback3, Me.btnAddStrut3, Me.btnAddRaker2, Me.btnAddSlab2, Me.btnAddFixed2, Me.btnAddSpring2, Me.btnAddWalerSupport2, Me.btnAddHeelblock2, Me.btnDrawWalerBeam2, Me.Separator43})
@@ -2198,7 +2207,9 @@ Partial Class DeepMainElegant
         Me.RibbonGroupPanel_EQ1.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_UseSeismic})
         Me.RibbonGroupPanel_EQ2.Controls.AddRange(New System.Windows.Forms.Control() {Me.RTXT_EQ_Ax, Me.RTXT_EQ_Az})
         Me.RibbonGroupPanel_EQ3.Controls.AddRange(New System.Windows.Forms.Control() {Me.DRP_EQ_Mode_TwoWalls, Me.TOG_EQ_ActiveCFS, Me.TOG_EQ_MO_TO_ROCK, Me.BTN_HighSeismicCriteria})
-        Me.RibbonGroupPanel_EQ4.Controls.AddRange(New System.Windows.Forms.Control() {Me.Label4, Me.Label7, Me.Label5, Me.Label6, Me.RibbonDrop_EQ_Method, Me.RibbonButton6, Me.CHK_EQ_FromHexc, Me.RTXT_EQ_B, Me.RBTN_EQ_PAR_Water, Me.RBTN_EQ_EditParatie})
+        ' Its drop-down, toggle and check box carry their captions and the B box its label (LabelText); the free labels
+        ' Label4, Label7, Label5 and Label6 (Method, Effects, Height, B Factor) stood in a column of their own, away from them.
+        Me.RibbonGroupPanel_EQ4.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonDrop_EQ_Method, Me.RibbonButton6, Me.CHK_EQ_FromHexc, Me.RTXT_EQ_B, Me.RBTN_EQ_PAR_Water, Me.RBTN_EQ_EditParatie})
         Me.RibbonGroupPanel_EQ5.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_FEM_Seismic_Mode})
         Me.RibbonGroup_Conventional_Methods.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonDrop_Drive, Me.RibbonDrop_Resist, Me.RibbonDrop_DR_BelowSub, Me.RBTN_DriveFluidPressures, Me.RBTN_Kp_USER, Me.BTN_DRIVE_KaMULT, Me.BTN_MinDrivingPressures, Me.DRP_BEAM_LEM})
         Me.RibbonGroupPanel24.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonDrop_SupportModel, Me.RibbonDropDown_Cantilever, Me.RBTN_StageMethods})
@@ -2210,7 +2221,9 @@ Partial Class DeepMainElegant
         Me.RibbonGroupBefRawData.Controls.AddRange(New System.Windows.Forms.Control() {Me.RBTN_PAR_ShowInput, Me.RBTN_PAR_ShowOutput, Me.RBTN_PAR_ShowXYE, Me.CHK_Paratie_CopyToDirectory})
         Me.RibbonGroup_Paratie_Zcut.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_UseZcut, Me.TXT_Zcut})
         Me.RGROUP_PARATIE_FS.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_UseParatieConventionalFS})
-        Me.RibbonGroupPanel_WallFriction.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonDrop_Wall1_D, Me.RTXT_Wall1_D, Me.RibbonDrop_Drive_FrictionMode, Me.RibbonDrop_RES_FrictionMode, Me.Separator4, Me.RibbonDrop_Wall2_D, Me.RTXT_Wall2_D, Me.RibbonDrop_Drive_FrictionMode2, Me.RibbonDrop_RES_FrictionMode2})
+        Me.RibbonGroupPanel_WallFriction.Controls.AddRange(New System.Windows.Forms.Control() {Me.ButtonGroup_Wall1_D, Me.RibbonDrop_Drive_FrictionMode, Me.RibbonDrop_RES_FrictionMode, Me.Separator4, Me.ButtonGroup_Wall2_D, Me.RibbonDrop_Drive_FrictionMode2, Me.RibbonDrop_RES_FrictionMode2})
+        Me.ButtonGroup_Wall1_D.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonDrop_Wall1_D, Me.RTXT_Wall1_D})
+        Me.ButtonGroup_Wall2_D.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonDrop_Wall2_D, Me.RTXT_Wall2_D})
         Me.RibbonGroup53.Controls.AddRange(New System.Windows.Forms.Control() {Me.LAB_WALL1_DELTA, Me.RTXT_Wall1_Ddrive, Me.LAB_WALL2_DELTA, Me.RTXT_Wall2_Drive})
         Me.RibbonGroup6.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_DoNotPerformWallSTR, Me.TOG_HideWallElementResults, Me.TOG_ShowTiebackDims, Me.TOG_ShearStrength})
         Me.RibbonGroup29.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonDrop_SCODE, Me.LABEL_SOILCODE, Me.SPL_CodeOptions, Me.RBTN_SCODES_EDIT, Me.SPLT_EC7_2023, Me.DRP_SCODES_USACE, Me.DRP_SCODES_CALTRANS, Me.DRP_HK_CODES, Me.DRP_CODES_CAN, Me.SPLT_CN_LoadCombs})
