@@ -94,6 +94,11 @@ Public Class ConventionalAnalysisTests
         Assert.Equal(CInt(uc_DriveResistList.DriveMethods.DriveMode_SelberHamp), ST.Drive_PressureMethod)
         ST.Drive_Ka_Mult = 1.2
         Assert.InRange(Moment(), Hand(1.2 / 3, 3) * 0.997, Hand(1.2 / 3, 3) * 1.003)
+        ' Ka and Ko: its form ("Ka + m(Ko - Ka)"), m 0.5 given; File > New's Ko 0.5
+        Command(70)
+        Assert.Equal(CInt(uc_DriveResistList.DriveMethods.DriveMode_KaKo), ST.Drive_PressureMethod)
+        ST.Drive_KaKoRat = 0.5
+        Assert.InRange(Moment(), Hand(5 / 12, 3) * 0.997, Hand(5 / 12, 3) * 1.003)
         ' Ka again, Passive Slope: its options form, a slope of 0.24 k/ft3 given
         Command(0)
         Command(62)
@@ -105,6 +110,12 @@ Public Class ConventionalAnalysisTests
         Command(11)
         Assert.Equal(LEMmethods.Resist_KpMult, ST.Resist_PressureMethod)
         Assert.InRange(Moment(), Hand(1 / 3, 3 / ST.Resist_KpDIV) * 0.997, Hand(1 / 3, 3 / ST.Resist_KpDIV) * 1.003)
+        ' German EAB, Schnabel 1982 and MSE: the code each button sets opens its form in the Drive body
+        Dim Forms = {uc_DriveResistList.DriveMethods.DriveMode_ManualEAB, uc_DriveResistList.DriveMethods.DriveMode_ManualEABorThreeStep_Trapezoidal, uc_DriveResistList.DriveMethods.DriveMode_SpectalFillSlope}
+        For i = 0 To 2
+            DeepCommandCenter.Apply_CalculationMethod({1078, 1082, 1083}(i), DS, 0, 1, 1)
+            Assert.Equal(CInt(Forms(i)), ST.Drive_PressureMethod)
+        Next
     End Sub
     <Fact>
     Public Sub SlurryTrenchPanelHoldsAboveTheWaterTable()

@@ -64,11 +64,11 @@ Partial Public Class uc_DriveResistList
         Drive_UserLoads = 104
         Drive_Vammen = 105
         DriveMode_SelberHamp = 9
-        DriveMode_ManualEAB = 107
+        DriveMode_ManualEAB = 10
         DriveMode_GW_FromFile = 108
         DriveMode_RifluxSmall = 109
-        DriveMode_ManualEABorThreeStep_Trapezoidal = 110
-        DriveMode_SpectalFillSlope = 111
+        DriveMode_ManualEABorThreeStep_Trapezoidal = 16
+        DriveMode_SpectalFillSlope = 17
     End Enum
     Public Enum ResistMethods
         Resist_UserArray = 4

@@ -3,7 +3,7 @@ Namespace DEEPEX2014
 Partial Module MOD_DeepCommandCenter
     ' Stage drive/resist pressure codes (MOD_Stages Drive_/Resist_ constants) that each menu command sets:
     ' Ka/at rest 0, Ko/Kp 1, Peck/custom Ko 2, trapezoid 3, user 4, two-step 5, FHWA 6, adaptive
-    ' apparent 7, Ka factor 9, two-step user 12; resist user Kp 4, passive slope 5.
+    ' apparent 7, Ka-Ko 8, Ka factor 9, two-step user 12; resist user Kp 4, passive slope 5.
     Public Enum PressureMethods
         Rankine = 0
         Coulomb = 1
@@ -12,7 +12,7 @@ Partial Module MOD_DeepCommandCenter
         Tschebotarioff = 5
         Terzaghi = 4
         Standard = 6
-        IteratedCoulomb = 7
+        IteratedCoulomb = 8
         Inclined_Rankine = 9
         Brake = 12
         CapeRecon = 7
