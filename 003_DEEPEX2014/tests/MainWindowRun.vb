@@ -164,6 +164,13 @@ Module MainWindowRun
             Console.WriteLine(String.Format(Globalization.CultureInfo.InvariantCulture, "SEISMICBOX typed={0} held={1} now={2} box={3}",
                                             Typed, Held, DS.Stages(DS.StageCur).EQ_ax, Ax.Text))
         Next
+        ' Project > Add Section, then File > New (OK, and No to the default project): the drawing's section tabs
+        Ribbon.SelectedTab = Ribbon.TabPages.Cast(Of TabPage)().First(Function(P) P.Text = "Project")
+        Dim Sections = CType(W.Controls.Find("TabControlDesignSection", True)(0), TabControl)
+        CType(W.Controls.Find("btnDesignSectionAdd", True)(0), Button).PerformClick()
+        Dim Before = Sections.TabCount
+        CType(Item("ButtonNew"), Button).PerformClick()
+        Console.WriteLine("NEWPROJECT before={0} tabs={1} selected={2}", Before, String.Join(",", Sections.TabPages.Cast(Of TabPage)().Select(Function(P) P.Text)), Sections.SelectedTab?.Text)
         AddHandler W.FormClosed, Sub() Console.WriteLine("MAINWINDOW closed")
         ' closed as its close box and File > Exit close it; each question it asks then is printed
         Closing = True
@@ -177,7 +184,9 @@ Module MainWindowRun
             Dim Buttons = Descendants(F).OfType(Of Button)().ToList()
             ' a message with OK alone: a refusal
             If Buttons.Count = 1 Then Console.WriteLine("REFUSAL " & F.Text)
-            Buttons.First(Function(B) Buttons.Count = 1 OrElse B.Text.Replace("&", "") = "No").PerformClick()
+            ' OK where there is no No (File > New's question whether to close the project)
+            Dim Choice = If(Buttons.Any(Function(B) B.Text.Replace("&", "") = "No"), "No", "OK")
+            Buttons.First(Function(B) Buttons.Count = 1 OrElse B.Text.Replace("&", "") = Choice).PerformClick()
         Next
     End Sub
 

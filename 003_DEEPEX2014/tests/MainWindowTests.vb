@@ -90,6 +90,14 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub NewProjectAfterAddSectionShowsItsOneSectionTab()
+        ' File > New with two section tabs open: the new project's section, by its name, in the one tab left; no error box
+        Dim Output = Run.Value.Item1
+        Assert.Contains("NEWPROJECT before=2 tabs=Base model selected=Base model" & vbLf, Output)
+        Assert.DoesNotContain("REFUSAL Error!", Output)
+    End Sub
+
+    <Fact>
     Public Sub DefaultProjectsSlopeGetsTheBishopFactorOfItsCircle()
         ' Calc All with the slope analysis of stage 1 (Operating) on: the search's one centre (0, 0)
         ' and its largest radius, 80 ft, give the critical circle, through the fill, under the

@@ -370,6 +370,12 @@ namespace Elegant.Ui
 
         public string Id { get; set; }
         public WF.TabPage SelectedTabPage { get => SelectedTab; set => SelectedTab = value; }
+
+        // Mono selects the first page added to an empty control and raises SelectedIndexChanged for it; .NET selects
+        // it without the event (a handler that rebuilds the tabs would take the page out again inside the Add)
+        bool firstPageAdded;
+        protected override void OnControlAdded(WF.ControlEventArgs e) { firstPageAdded = TabCount == 1 && SelectedIndex < 0; base.OnControlAdded(e); }
+        protected override void OnSelectedIndexChanged(EventArgs e) { if (firstPageAdded) firstPageAdded = false; else base.OnSelectedIndexChanged(e); }
     }
 
     public class TabPage : WF.TabPage, Control

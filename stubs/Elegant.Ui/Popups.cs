@@ -15,7 +15,7 @@ namespace Elegant.Ui
         void System.ComponentModel.ISupportInitialize.BeginInit() { }
         void System.ComponentModel.ISupportInitialize.EndInit() { }
 
-        WF.ToolStripDropDown drop;
+        WF.ToolStripDropDown drop, last;
         public Popup() { }
         public Popup(IContainer container) { container?.Add(this); }
         public Font Font { get; set; }
@@ -35,11 +35,15 @@ namespace Elegant.Ui
         public void Show(WF.Control owner, Point location)
         {
             Hide();
+            Release();
             var content = CreateContent();
             if (Font != null) content.Font = Font;
-            drop = new WF.ToolStripDropDown { Padding = WF.Padding.Empty };
+            last = drop = new WF.ToolStripDropDown { Padding = WF.Padding.Empty };
             // the host keeps the content's font (by default it gives it the drop-down's), in which its items were measured
             var host = new WF.ToolStripControlHost(content) { Font = content.Font, Margin = WF.Padding.Empty, Padding = WF.Padding.Empty, AutoSize = false, Size = content.Size };
+            // Mono's host disposes its control from its finalizer too, on the finalizer thread, where the control's double
+            // buffer is then freed twice (an unhandled NullReferenceException); the content is shown again by the next host
+            GC.SuppressFinalize(host);
             drop.Items.Add(host);
             drop.Closed += (s, e) => OnClosed();
             location += PlacementOffset;
@@ -47,6 +51,9 @@ namespace Elegant.Ui
         }
         public void Show(Point screenLocation) => Show(null, screenLocation);
         public void Hide() { if (drop != null) { var d = drop; drop = null; d.Close(); } }
+        /// <summary>Disposes the drop-down shown last, once closed, when the popup shows again or is disposed; its content is taken out first.</summary>
+        void Release() { if (last == null) return; last.Items.Clear(); last.Dispose(); last = null; }
+        protected override void Dispose(bool disposing) { if (disposing) { Hide(); Release(); } base.Dispose(disposing); }
         protected virtual void OnClosed() { }
     }
 

@@ -346,6 +346,7 @@ Partial Public Class DeepMainElegant
         End Try
         XML_DeepEX_Save.InitializeMissingItems(P3.Linings)
         XML_DeepEX_Save.InitializeMissingItems(P3.TimeHistoryMultipliers)
+        DS(0).Name = "Base model"
 
         ' With SKIP_NEWmdiChild set, the model is still reset but no tab, list, tree or
         ' load-combination display is refreshed.
@@ -425,8 +426,6 @@ Partial Public Class DeepMainElegant
         Catch ex As Exception
             Console.WriteLine("3D project initialization failed")
         End Try
-
-        DS(0).Name = "Base model"
 
 
     End Sub

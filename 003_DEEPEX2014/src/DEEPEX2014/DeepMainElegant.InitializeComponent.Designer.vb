@@ -250,7 +250,7 @@ Partial Class DeepMainElegant
             New System.Windows.Forms.TreeNode("Surface Loads", New System.Windows.Forms.TreeNode() {New System.Windows.Forms.TreeNode("Uniform Area Surcharges"), New System.Windows.Forms.TreeNode("Point Loads"), New System.Windows.Forms.TreeNode("Vehicles"), New System.Windows.Forms.TreeNode("Surcharge Grids")}),
             New System.Windows.Forms.TreeNode("3D Items", New System.Windows.Forms.TreeNode() {New System.Windows.Forms.TreeNode("Nodes"), New System.Windows.Forms.TreeNode("Variable Nodes"), New System.Windows.Forms.TreeNode("Perimeters"), New System.Windows.Forms.TreeNode("Surfaces"), New System.Windows.Forms.TreeNode("Wall Perimeters"), New System.Windows.Forms.TreeNode("Wale Segments"), New System.Windows.Forms.TreeNode("Anchors"), New System.Windows.Forms.TreeNode("Struts"), New System.Windows.Forms.TreeNode("Slabs")})})
         Me.SplitContainerCenter = New System.Windows.Forms.SplitContainer() With {.Name = "SplitContainerCenter", .Dock = System.Windows.Forms.DockStyle.Fill}
-        Me.TabControlDesignSection = New System.Windows.Forms.TabControl() With {.Name = "TabControlDesignSection", .Dock = System.Windows.Forms.DockStyle.Fill}
+        Me.TabControlDesignSection = New Elegant.Ui.TabControl() With {.Name = "TabControlDesignSection", .Dock = System.Windows.Forms.DockStyle.Fill}
         Me.ApplicationMenu1 = New Elegant.Ui.ApplicationMenu()
         Me.ButtonNew = New Elegant.Ui.Button() With {.Name = "ButtonNew", .Text = "New"}
         Me.ButtonOpen = New Elegant.Ui.Button() With {.Name = "ButtonOpen", .Text = "Open"}
