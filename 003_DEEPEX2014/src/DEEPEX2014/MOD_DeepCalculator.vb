@@ -12,14 +12,14 @@ Partial Module MOD_DeepCalculator
     Public Sub Update_TXTbox(ByRef TXTB As TextBox, ByRef TXT As String)
 
         ' Callers may pass Nothing when there is no text box to update; the message is then
-        ' dropped.
-        If TXTB Is Nothing Then
+        ' dropped, as it is for a box that is not shown (each set lays the whole text out again).
+        If TXTB Is Nothing OrElse Not TXTB.Visible Then
             Exit Sub
         End If
 
         ' The new message is placed before the existing text, so the latest progress line appears
-        ' at the top.
-        TXTB.Text = TXT + TXTB.Text
+        ' at the top; only the latest 500 characters are kept.
+        TXTB.Text = Microsoft.VisualBasic.Left(TXT + TXTB.Text, 500)
         ' Forces a repaint so messages show while the long calculation keeps the UI thread busy.
         TXTB.Refresh()
     End Sub

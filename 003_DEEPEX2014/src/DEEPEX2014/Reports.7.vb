@@ -801,8 +801,8 @@ Partial Module Reports
 
                     GlobalResultSummary.GenerateToeFStable(Project3D.DesignSections(dsIndex).Staging(0).S, testArray, Project3D.DesignSections(dsIndex))
                     Try
-                        For i = 1 To testArray.GetUpperBound(1)
-                            testArray(0, i) = i - 1 & ":" & Project3D.DesignSections(dsIndex).Staging(0).S(i - 1).Name
+                        For i = 0 To testArray.GetUpperBound(1)
+                            testArray(0, i) = i & ":" & Project3D.DesignSections(dsIndex).Staging(0).S(i).Name
                         Next
                     Catch ex As Exception
                     End Try
