@@ -101,6 +101,22 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub MessagesTabShowsCalcAllsLinesWithNothingOverThem()
+        ' the default project's calculation messages, several lines, in a box showing ten and more, no control over another
+        Dim Line = Run.Value.Item1.Split({vbLf}, StringSplitOptions.None).First(Function(L) L.StartsWith("MESSAGES "))
+        Dim V = Line.Trim().Split(" "c).Skip(1).ToDictionary(Function(S) S.Split("="c)(0), Function(S) CInt(S.Split("="c)(1)))
+        Assert.True(V("lines") > 3 AndAlso V("rows") >= 10, Line)
+        Assert.True(V("overlaps") = 0, Line)
+    End Sub
+
+    <Fact>
+    Public Sub WallFrictionPanelLabelsItsDriveAndResistBoxesAndStoresTheDriveValue()
+        ' auto thrust: the wall's drive and resist boxes beside their labels, no second wall's box with one wall;
+        ' 40 typed in the drive box is the wall's drive friction (percent type)
+        Assert.Contains("WALLDELTA labels=Drive,Resist wall2=False drive=40" & vbLf, Run.Value.Item1)
+    End Sub
+
+    <Fact>
     Public Sub DefaultProjectsSlopeGetsTheBishopFactorOfItsCircle()
         ' Calc All with the slope analysis of stage 1 (Operating) on: the search's one centre (0, 0)
         ' and its largest radius, 80 ft, give the critical circle, through the fill, under the

@@ -28,7 +28,7 @@ namespace Elegant.Ui
         internal int EditorWidth { get => editorWidth; set { editorWidth = value; Reapply(); } }
         // a fixed informativeness level without a label (ComboBoxInformativenessLevel:ComboBox) shows the editor alone
         internal string Level { get => level; set { level = value; Reapply(); } }
-        bool Active => !string.IsNullOrEmpty(text) && (level == null || level.EndsWith("WithLabel")) && editorWidth > 0 && outer.Width > editorWidth && editor.Dock == WF.DockStyle.None;
+        bool Active => !string.IsNullOrEmpty(text) && (level == null || level.EndsWith("WithLabel")) && editorWidth > 0 && outer.Width > editorWidth && (editor.Dock == WF.DockStyle.None || editor.Dock == WF.DockStyle.Top);
 
         /// <summary>The bounds the editor takes when the whole control is asked to take r.</summary>
         internal Rectangle Inner(Rectangle r)

@@ -8,8 +8,8 @@
 Namespace DEEPEX2014
 Partial Class DeepMainElegant
 
-    ' A wall's friction box stands beside its Wall δ drop-down, which names it (the program clears the box's own label,
-    ' DeepMainElegant.21.vb).
+    ' A wall's friction boxes stand in its PAN_WALL_DELTA_DRIVE panel beside its Wall δ drop-down, which names them: the
+    ' label, the drive box and the resist box top-down, which the program shows, labels and sizes (DeepMainElegant.21.vb).
     Friend WithEvents ButtonGroup_Wall1_D As Elegant.Ui.ButtonGroup
     Friend WithEvents ButtonGroup_Wall2_D As Elegant.Ui.ButtonGroup
 
@@ -103,13 +103,13 @@ Partial Class DeepMainElegant
         Me.RibbonDrop_Wall1_D = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_Wall1_D", .Text = "Wall 1 δ"}
         Me.RibbonDrop_Drive_FrictionMode = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_Drive_FrictionMode", .Text = "Drive", .Tag = "Drive: "}
         Me.RibbonDrop_RES_FrictionMode = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_RES_FrictionMode", .Text = "Resist", .Tag = "Resist: "}
-        Me.RTXT_Wall1_D = New Elegant.Ui.TextBox() With {.Name = "RTXT_Wall1_D", .Size = New System.Drawing.Size(60, 20)}
+        Me.RTXT_Wall1_D = New Elegant.Ui.TextBox() With {.Name = "RTXT_Wall1_D", .TextEditorWidth = 40, .Dock = System.Windows.Forms.DockStyle.Top}
         Me.Separator4 = New Elegant.Ui.Separator() With {.Name = "Separator4"}
         Me.ButtonGroup_Wall2_D = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroup_Wall2_D"}
         Me.RibbonDrop_Wall2_D = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_Wall2_D", .Text = "Wall 2 δ"}
         Me.RibbonDrop_Drive_FrictionMode2 = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_Drive_FrictionMode2", .Text = "Drive", .Tag = "Drive: "}
         Me.RibbonDrop_RES_FrictionMode2 = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_RES_FrictionMode2", .Text = "Resist", .Tag = "Resist: "}
-        Me.RTXT_Wall2_D = New Elegant.Ui.TextBox() With {.Name = "RTXT_Wall2_D", .Size = New System.Drawing.Size(60, 20)}
+        Me.RTXT_Wall2_D = New Elegant.Ui.TextBox() With {.Name = "RTXT_Wall2_D", .TextEditorWidth = 40, .Dock = System.Windows.Forms.DockStyle.Top}
         Me.RibbonDrop_SupportModel = New Elegant.Ui.DropDown() With {.Name = "RibbonDrop_SupportModel", .Text = "Support Model", .Tag = "Support Model: "}
         Me.RibbonDropDown_Cantilever = New Elegant.Ui.DropDown() With {.Name = "RibbonDropDown_Cantilever", .Text = "Cantilever", .Tag = "Cantilever: "}
         Me.RBTN_StageMethods = New Elegant.Ui.Button() With {.Name = "RBTN_StageMethods", .Text = "Stage Methods"}
@@ -268,9 +268,9 @@ Partial Class DeepMainElegant
         Me.ButtonGroup1 = New Elegant.Ui.ButtonGroup() With {.Name = "ButtonGroup1"}
         Me.TabControl4 = New System.Windows.Forms.TabControl() With {.Name = "TabControl4", .Dock = System.Windows.Forms.DockStyle.Fill}
         Me.TabPage15 = New System.Windows.Forms.TabPage() With {.Name = "TabPage15", .Text = "Analysis Log"}
-        Me.TXT_Anal_PRG = New System.Windows.Forms.TextBox() With {.Name = "TXT_Anal_PRG", .Location = New System.Drawing.Point(3, 3)}
+        Me.TXT_Anal_PRG = New System.Windows.Forms.TextBox() With {.Name = "TXT_Anal_PRG", .Multiline = True, .ScrollBars = System.Windows.Forms.ScrollBars.Vertical, .Dock = System.Windows.Forms.DockStyle.Fill}
         Me.TabPage16 = New System.Windows.Forms.TabPage() With {.Name = "TabPage16", .Text = "Messages"}
-        Me.TXT_CalgMSG = New System.Windows.Forms.TextBox() With {.Name = "TXT_CalgMSG", .Location = New System.Drawing.Point(3, 3)}
+        Me.TXT_CalgMSG = New System.Windows.Forms.TextBox() With {.Name = "TXT_CalgMSG", .Multiline = True, .ScrollBars = System.Windows.Forms.ScrollBars.Vertical, .Dock = System.Windows.Forms.DockStyle.Fill}
         Me.RBTN_Show_CF = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Show_CF", .Text = "Show CF"}
         Me.RBTN_Show_Dim = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Show_Dim", .Text = "Show Dimensions"}
         Me.RBTN_Show_Assumptions = New Elegant.Ui.ToggleButton() With {.Name = "RBTN_Show_Assumptions", .Text = "Show Assumptions"}
@@ -409,7 +409,7 @@ Partial Class DeepMainElegant
         Me.RBTM_ALLother_AASHTO_ASD = New Elegant.Ui.Button() With {.Name = "RBTM_ALLother_AASHTO_ASD", .Text = "AASHTO ASD, 2000"}
         Me.RBTM_ALLother_AASHTO_ULT00 = New Elegant.Ui.Button() With {.Name = "RBTM_ALLother_AASHTO_ULT00", .Text = "AASHTO Strength, 2000"}
         Me.Separator12 = New Elegant.Ui.Separator() With {.Name = "Separator12"}
-        Me.CHK_UseWall = New System.Windows.Forms.CheckedListBox() With {.Name = "CHK_UseWall", .Location = New System.Drawing.Point(3, 29)}
+        Me.CHK_UseWall = New System.Windows.Forms.CheckedListBox() With {.Name = "CHK_UseWall", .Dock = System.Windows.Forms.DockStyle.Top, .Height = 36}
         Me.PopupMenu23 = New Elegant.Ui.PopupMenu()
         Me.RTB_Base = New Elegant.Ui.Button() With {.Name = "RTB_Base", .Text = "Default"}
         Me.RTB_AutoItalian = New Elegant.Ui.Button() With {.Name = "RTB_AutoItalian", .Text = "Auto Italian"}
@@ -484,7 +484,7 @@ Partial Class DeepMainElegant
         Me.BTN_CloseProgram = New Elegant.Ui.Button() With {.Name = "BTN_CloseProgram", .Text = "CloseProgram"}
         Me.RibbonGroup6 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup6", .Text = "Wall checks"}
         Me.BTN_WhatIsNew = New Elegant.Ui.Button() With {.Name = "BTN_WhatIsNew", .Text = "What's New"}
-        Me.ProgressBar1 = New System.Windows.Forms.ProgressBar() With {.Name = "ProgressBar1", .Location = New System.Drawing.Point(3, 55)}
+        Me.ProgressBar1 = New System.Windows.Forms.ProgressBar() With {.Name = "ProgressBar1", .Dock = System.Windows.Forms.DockStyle.Top}
         Me.recentDocumentControl = New Elegant.Ui.RecentDocumentsControl() With {.Name = "recentDocumentControl"}
         Me.BTN_EditMaxPassivePressureLimit = New Elegant.Ui.Button() With {.Name = "BTN_EditMaxPassivePressureLimit", .Text = "Max Passive Pressure"}
         Me.Separator33 = New Elegant.Ui.Separator() With {.Name = "Separator33"}
@@ -685,7 +685,7 @@ Partial Class DeepMainElegant
         Me.TOG_SLOPE_CHAR_3 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_3", .Text = "Permanent", .Tag = 3}
         Me.TOG_SLOPE_CHAR_4 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_4", .Text = "Extreme Earthquake", .Tag = 4}
         Me.TOG_SLOPE_CHAR_5 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_SLOPE_CHAR_5", .Text = "Extreme Water", .Tag = 5}
-        Me.Panel6 = New System.Windows.Forms.Panel() With {.Name = "Panel6", .Location = New System.Drawing.Point(3, 81)}
+        Me.Panel6 = New System.Windows.Forms.Panel() With {.Name = "Panel6", .Dock = System.Windows.Forms.DockStyle.Bottom, .Height = 180}
         Me.btnMoveUp = New Elegant.Ui.Button() With {.Name = "btnMoveUp", .Text = "Move Up"}
         Me.btnMoveDown = New Elegant.Ui.Button() With {.Name = "btnMoveDown", .Text = "Move Down"}
         Me.buttonAddBlankDS = New Elegant.Ui.Button() With {.Name = "buttonAddBlankDS", .Text = "Add Blank Section"}
@@ -927,12 +927,12 @@ Partial Class DeepMainElegant
         Me.TOG_WallDeltaDifferentDrive1 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_WallDeltaDifferentDrive1", .Text = "Different Driving δ"}
         Me.TOG_WallDeltaDifferentDrive2 = New Elegant.Ui.ToggleButton() With {.Name = "TOG_WallDeltaDifferentDrive2", .Text = "Different Driving δ"}
         Me.Separator96 = New Elegant.Ui.Separator() With {.Name = "Separator96"}
-        Me.PAN_WALL_DELTA_DRIVE1 = New Elegant.Ui.Panel() With {.Name = "PAN_WALL_DELTA_DRIVE1"}
-        Me.RTXT_Wall1_Ddrive = New Elegant.Ui.TextBox() With {.Name = "RTXT_Wall1_Ddrive"}
-        Me.PAN_WALL_DELTA_DRIVE2 = New Elegant.Ui.Panel() With {.Name = "PAN_WALL_DELTA_DRIVE2"}
-        Me.RTXT_Wall2_Drive = New Elegant.Ui.TextBox() With {.Name = "RTXT_Wall2_Drive"}
-        Me.LAB_WALL1_DELTA = New Elegant.Ui.Label() With {.Name = "LAB_WALL1_DELTA", .Text = "Wall 1 δ"}
-        Me.LAB_WALL2_DELTA = New Elegant.Ui.Label() With {.Name = "LAB_WALL2_DELTA", .Text = "Wall 2 δ"}
+        Me.PAN_WALL_DELTA_DRIVE1 = New Elegant.Ui.Panel() With {.Name = "PAN_WALL_DELTA_DRIVE1", .Size = New System.Drawing.Size(60, 30)}
+        Me.RTXT_Wall1_Ddrive = New Elegant.Ui.TextBox() With {.Name = "RTXT_Wall1_Ddrive", .TextEditorWidth = 40, .Dock = System.Windows.Forms.DockStyle.Top}
+        Me.PAN_WALL_DELTA_DRIVE2 = New Elegant.Ui.Panel() With {.Name = "PAN_WALL_DELTA_DRIVE2", .Size = New System.Drawing.Size(60, 30)}
+        Me.RTXT_Wall2_Drive = New Elegant.Ui.TextBox() With {.Name = "RTXT_Wall2_Drive", .TextEditorWidth = 40, .Dock = System.Windows.Forms.DockStyle.Top}
+        Me.LAB_WALL1_DELTA = New Elegant.Ui.Label() With {.Name = "LAB_WALL1_DELTA", .Text = "Wall 1 δ", .Dock = System.Windows.Forms.DockStyle.Top}
+        Me.LAB_WALL2_DELTA = New Elegant.Ui.Label() With {.Name = "LAB_WALL2_DELTA", .Text = "Wall 2 δ", .Dock = System.Windows.Forms.DockStyle.Top}
         Me.Separator97 = New Elegant.Ui.Separator() With {.Name = "Separator97"}
         Me.TOG_UseRowesMethod = New Elegant.Ui.ToggleButton() With {.Name = "TOG_UseRowesMethod", .Text = "Rowe's Method"}
         Me.SPLT_THRUST = New Elegant.Ui.SplitButton() With {.Name = "SPLT_THRUST", .Text = "Thrust"}
@@ -2162,7 +2162,7 @@ Partial Class DeepMainElegant
         Me.RibbonTabPage11.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup30, Me.RibbonGroup55, Me.RibbonGroup9, Me.RibbonGroupPanel17})
         Me.RibbonTabPage12.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroupPanel_EQ1, Me.RibbonGroupPanel_EQ2, Me.RibbonGroupPanel_EQ3, Me.RibbonGroupPanel_EQ4, Me.RibbonGroupPanel_EQ5})
         Me.RibbonTabPage10.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup_Conventional_Methods, Me.RibbonGroupPanel24, Me.RibbonGroup_Conventional_WallEmbed, Me.RibbonGroup_Conventional_Basal, Me.RibbonGroup_Conventional_OptimizeToe, Me.RibbonGroup28})
-        Me.RibbonTabPage13.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroupPanel18, Me.RibbonGroupBefRawData, Me.RibbonGroup_Paratie_Zcut, Me.RGROUP_PARATIE_FS, Me.RibbonGroupPanel_WallFriction, Me.RibbonGroup53, Me.RibbonGroup6})
+        Me.RibbonTabPage13.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroupPanel18, Me.RibbonGroupBefRawData, Me.RibbonGroup_Paratie_Zcut, Me.RGROUP_PARATIE_FS, Me.RibbonGroupPanel_WallFriction, Me.RibbonGroup6})
         Me.RibbonTabPage14.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup29, Me.RibbonGroup60, Me.RibbonGroup5, Me.GROUP_Cracking, Me.RibbonGroup_PileSettings, Me.RibbonGroup4})
         Me.RibbonTabPage7.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup_Results_Stability, Me.RBTN_Results_Moment, Me.RibbonGroup36, Me.RibbonGroup_Results_SoilMass, Me.RibbonGroup45})
         Me.RibbonTabPage8.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonGroup1, Me.RibbonGroup38, Me.RibbonGroup2, Me.RibbonGroup3, Me.RibbonGroupDiagrams, Me.RibbonGroupFEM, Me.Ribbon_Dynamic_PostProcess, Me.Group_UserGraphs})
@@ -2222,9 +2222,10 @@ Partial Class DeepMainElegant
         Me.RibbonGroup_Paratie_Zcut.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_UseZcut, Me.TXT_Zcut})
         Me.RGROUP_PARATIE_FS.Controls.AddRange(New System.Windows.Forms.Control() {Me.CHK_UseParatieConventionalFS})
         Me.RibbonGroupPanel_WallFriction.Controls.AddRange(New System.Windows.Forms.Control() {Me.ButtonGroup_Wall1_D, Me.RibbonDrop_Drive_FrictionMode, Me.RibbonDrop_RES_FrictionMode, Me.Separator4, Me.ButtonGroup_Wall2_D, Me.RibbonDrop_Drive_FrictionMode2, Me.RibbonDrop_RES_FrictionMode2})
-        Me.ButtonGroup_Wall1_D.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonDrop_Wall1_D, Me.RTXT_Wall1_D})
-        Me.ButtonGroup_Wall2_D.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonDrop_Wall2_D, Me.RTXT_Wall2_D})
-        Me.RibbonGroup53.Controls.AddRange(New System.Windows.Forms.Control() {Me.LAB_WALL1_DELTA, Me.RTXT_Wall1_Ddrive, Me.LAB_WALL2_DELTA, Me.RTXT_Wall2_Drive})
+        Me.ButtonGroup_Wall1_D.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonDrop_Wall1_D, Me.PAN_WALL_DELTA_DRIVE1})
+        Me.PAN_WALL_DELTA_DRIVE1.Controls.AddRange(New System.Windows.Forms.Control() {Me.RTXT_Wall1_D, Me.RTXT_Wall1_Ddrive, Me.LAB_WALL1_DELTA})
+        Me.ButtonGroup_Wall2_D.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonDrop_Wall2_D, Me.PAN_WALL_DELTA_DRIVE2})
+        Me.PAN_WALL_DELTA_DRIVE2.Controls.AddRange(New System.Windows.Forms.Control() {Me.RTXT_Wall2_D, Me.RTXT_Wall2_Drive, Me.LAB_WALL2_DELTA})
         Me.RibbonGroup6.Controls.AddRange(New System.Windows.Forms.Control() {Me.BTN_DoNotPerformWallSTR, Me.TOG_HideWallElementResults, Me.TOG_ShowTiebackDims, Me.TOG_ShearStrength})
         Me.RibbonGroup29.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonDrop_SCODE, Me.LABEL_SOILCODE, Me.SPL_CodeOptions, Me.RBTN_SCODES_EDIT, Me.SPLT_EC7_2023, Me.DRP_SCODES_USACE, Me.DRP_SCODES_CALTRANS, Me.DRP_HK_CODES, Me.DRP_CODES_CAN, Me.SPLT_CN_LoadCombs})
         Me.RibbonGroup60.Controls.AddRange(New System.Windows.Forms.Control() {Me.RibbonDrop_SteelCode_Allow, Me.RDROP_STR_Standard, Me.RBTN_CONC_Code, Me.CHK_Use_WallFS, Me.CHK_IncludeAxial, Me.RTXT_Wall_STR_FS, Me.TOG_UsePlasticModulusSheetPiles})
