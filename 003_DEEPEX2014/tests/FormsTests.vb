@@ -140,6 +140,36 @@ Public Class FormsTests
     End Sub
 
     <Fact>
+    Public Sub PileProfileSettingsLabelTheSafetyFactorsAndStoreTheStructuralCodeChosen()
+        ' Analysis > Edit Pile Profile: New FRM_PileAnalysisSettings(profile, name, n) shows the dialog; OK writes back
+        MOD_3D_Project.Project3D = New MOD_3D_Project.Project3D_Deep
+        SetUpPILEstrCodes(PileSTRCodes, 1)
+        Dim P As New PileAnalysisProfile(New MODprojectInfo.ProjectInformation) With {.Name = "Drilled"}
+        Dim Shown As String = Nothing
+        Dim Edit = Sub(d As FRM_PileAnalysisSettings, shaft As String, bearing As String, code As Integer)
+                       ' the safety factors' labels shown in their group, the boxes within it, and the method list
+                       Dim G = Ctl(Of GroupBox)(d, "GroupBox7"), Methods = Ctl(Of Elegant.Ui.ComboBox)(d, "CBX_PileSTRmethod")
+                       Shown = String.Join(",", G.Controls.OfType(Of Label).Where(Function(L) L.Visible).OrderBy(Function(L) L.Top).Select(Function(L) L.Text)) &
+                               " inside=" & G.Controls.Cast(Of Control).All(Function(C) C.Right <= G.ClientSize.Width) &
+                               " items=" & Methods.Items.Count & ":" & CStr(Methods.Items.Cast(Of Object).FirstOrDefault()) & " selected=" & Methods.SelectedIndex
+                       If shaft IsNot Nothing Then Ctl(Of TextBox)(d, "TXT_FS_Shaft").Text = shaft : Ctl(Of TextBox)(d, "TXT_FS_Bearing").Text = bearing
+                       If code >= 0 Then Methods.SelectedIndex = code
+                       Ctl(Of Button)(d, "BTNOk").PerformClick()
+                   End Sub
+        Dim tm = OnDialog(Of FRM_PileAnalysisSettings)(Sub(d) Edit(d, "2.5", "2.75", 2))
+        Dim F As New FRM_PileAnalysisSettings(P, P.Name, 0)
+        tm.Dispose()
+        Assert.Equal("Safety Factor Shaft,Safety Factor Bearing inside=True items=" & (PileSTRCodes.Count + 1) & ":Default settings selected=1", Shown)
+        Assert.Equal({2.5, 2.75, 1.0}, {P.H.FS_HelicalShaft, P.H.FS_HelicalBearing, CDbl(P.H.PileSTRcode)})
+        ' opened again: the code chosen is selected, and OK without a change keeps it
+        tm = OnDialog(Of FRM_PileAnalysisSettings)(Sub(d) Edit(d, Nothing, Nothing, -1))
+        F = New FRM_PileAnalysisSettings(P, P.Name, 0)
+        tm.Dispose()
+        Assert.EndsWith(" selected=2", Shown)
+        Assert.Equal(1, P.H.PileSTRcode)
+    End Sub
+
+    <Fact>
     Public Sub SteelGradePickedGivesItsYieldStress()
         ' FRM_SteelBeam: valFy > 0 goes into TXT_Fy
         MOD_3D_Project.Project3D = New MOD_3D_Project.Project3D_Deep

@@ -104,15 +104,22 @@ Module MainWindowRun
             ' with the slope analysis of stage 1 (Operating) on, as the Slope tab's "Slope Use" sets it
             ' on the stage shown (the section's stage, which Stages() reads, when it has no second wall)
             DS.Stages(1).AnalyzeSlopeStability = True
-            ' into the side panel's log and messages boxes, its Messages tab shown, as Calc All does
-            Dim Side = CType(W.Controls.Find("TabControl4", True)(0), TabControl)
+            ' into the side panel's log and messages boxes, its Messages tab shown with the progress bar, as Calc All does
+            Dim Side = CType(W.Controls.Find("TabControl4", True)(0), TabControl), Bar = W.Controls.Find("ProgressBar1", True)(0)
             Side.SelectedIndex = 1
+            Bar.Visible = True
             Dim Log = CType(W.Controls.Find("TXT_Anal_PRG", True)(0), TextBox), Messages = CType(W.Controls.Find("TXT_CalgMSG", True)(0), TextBox)
             MOD_DeepCalculator.DeepCalculator.CalculateALLnew(MOD_3D_Project.Project3D, Nothing, DS, Log, Messages, 0, Nothing, 0, Nothing, False, False, False)
-            ' the lines the Messages box holds, how many it shows at its size, and the tab's controls lying over another
+            ' the lines the Messages box holds, how many it shows at its size, and the tab's controls lying over another;
+            ' then whether the box keeps its size when the run's end shows the Analysis Log and hides the progress bar and
+            ' the Messages tab is clicked again
             Dim Parts = Side.TabPages(1).Controls.Cast(Of Control)().Where(Function(C) C.Visible).ToList()
-            Console.WriteLine("MESSAGES lines={0} rows={1} overlaps={2}", Messages.Lines.Length, Messages.ClientSize.Height \ Messages.Font.Height,
-                              Parts.Sum(Function(A) Parts.Where(Function(B) B IsNot A AndAlso A.Bounds.IntersectsWith(B.Bounds)).Count()) \ 2)
+            Dim Size = Messages.Size
+            Side.SelectedIndex = 0
+            Bar.Visible = False
+            Side.SelectedIndex = 1
+            Console.WriteLine("MESSAGES lines={0} rows={1} overlaps={2} kept={3}", Messages.Lines.Length, Messages.ClientSize.Height \ Messages.Font.Height,
+                              Parts.Sum(Function(A) Parts.Where(Function(B) B IsNot A AndAlso A.Bounds.IntersectsWith(B.Bounds)).Count()) \ 2, Messages.Size = Size)
             Dim Stages = Enumerable.Range(0, DS.GetNumberOfStages() + 1).Select(Function(i) DS.Staging(0).S(i)).ToList()
             Console.WriteLine("DEFAULTPROJECT rtwall={0} stages={1} calculated={2} toefsrot={3}", DS.Staging(0).MyWall.UseRT_Wall,
                               Stages.Count, Stages.Where(Function(S) S.IsCalculated).Count(), Stages.Last().ToeFSrot)
@@ -166,8 +173,13 @@ Module MainWindowRun
         Drive.Focus()
         Drive.Text = "40"
         Item("RTXT_Wall1_D").Focus()
-        Console.WriteLine("WALLDELTA labels={0} wall2={1} drive={2}", String.Join(",", Item("PAN_WALL_DELTA_DRIVE1").Controls.OfType(Of Label)().Where(Function(L) L.Visible).Select(Function(L) L.Text)),
-                          Item("RTXT_Wall2_Drive").Visible, DS.Staging(0).MyWall.DFR_AP)
+        Dim Stored = DS.Staging(0).MyWall.DFR_AP
+        ' then "abc" typed there: the box puts back the drive value
+        Drive.Focus()
+        Drive.Text = "abc"
+        Item("RTXT_Wall1_D").Focus()
+        Console.WriteLine("WALLDELTA labels={0} wall2={1} drive={2} abc={3}:{4}", String.Join(",", Item("PAN_WALL_DELTA_DRIVE1").Controls.OfType(Of Label)().Where(Function(L) L.Visible).Select(Function(L) L.Text)),
+                          Item("RTXT_Wall2_Drive").Visible, Stored, Drive.Text, DS.Staging(0).MyWall.DFR_AP)
         ' typed into the Seismic tab's Ax and Az boxes and left with Tab, as a user does: kh 1.5 (refused; then a
         ' mouse move over the drawing leaves the box (twice) for the command line), 0.35 (Yes to 0.4 g), 0 (one
         ' key); kv -1.2 (refused), 0

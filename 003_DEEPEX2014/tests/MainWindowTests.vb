@@ -101,19 +101,20 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub MessagesTabShowsCalcAllsLinesWithNothingOverThem()
-        ' the default project's calculation messages, several lines, in a box showing ten and more, no control over another
+    Public Sub MessagesTabShowsCalcAllsLinesWithNothingOverThemAndKeepsItsSizeAfterTheRun()
+        ' the default project's calculation messages, several lines, in a box showing ten and more, no control over another;
+        ' the box not resized while its tab is hidden (its lines would then wrap under its scroll bar)
         Dim Line = Run.Value.Item1.Split({vbLf}, StringSplitOptions.None).First(Function(L) L.StartsWith("MESSAGES "))
-        Dim V = Line.Trim().Split(" "c).Skip(1).ToDictionary(Function(S) S.Split("="c)(0), Function(S) CInt(S.Split("="c)(1)))
-        Assert.True(V("lines") > 3 AndAlso V("rows") >= 10, Line)
-        Assert.True(V("overlaps") = 0, Line)
+        Dim V = Line.Trim().Split(" "c).Skip(1).ToDictionary(Function(S) S.Split("="c)(0), Function(S) S.Split("="c)(1))
+        Assert.True(CInt(V("lines")) > 3 AndAlso CInt(V("rows")) >= 10, Line)
+        Assert.True(V("overlaps") = "0" AndAlso V("kept") = "True", Line)
     End Sub
 
     <Fact>
     Public Sub WallFrictionPanelLabelsItsDriveAndResistBoxesAndStoresTheDriveValue()
         ' auto thrust: the wall's drive and resist boxes beside their labels, no second wall's box with one wall;
-        ' 40 typed in the drive box is the wall's drive friction (percent type)
-        Assert.Contains("WALLDELTA labels=Drive,Resist wall2=False drive=40" & vbLf, Run.Value.Item1)
+        ' 40 typed in the drive box is the wall's drive friction (percent type); "abc" typed then puts back 40, not the resist value
+        Assert.Contains("WALLDELTA labels=Drive,Resist wall2=False drive=40 abc=40:40" & vbLf, Run.Value.Item1)
     End Sub
 
     <Fact>

@@ -164,8 +164,10 @@ namespace Elegant.Ui
         protected override void ScaleCore(float dx, float dy) { if (!side.Scale(dx, dy)) base.ScaleCore(dx, dy); }
         public string Id { get; set; }
         public string KeyTip { get; set; }
-        public string InformativenessMinimumLevel { get; set; }
+        public string InformativenessMinimumLevel { get => side.MinimumLevel; set => side.MinimumLevel = value; }
         public string InformativenessFixedLevel { get; set; }
+        // the box alone keeps the minimum height; the minimum width is the whole control's (EditorLabel)
+        public override Size MinimumSize { get => base.MinimumSize; set { side.MinimumWidth = value.Width; base.MinimumSize = new Size(0, value.Height); } }
         ScreenTip screenTip;
         public ScreenTip ScreenTip => screenTip ?? (screenTip = new ScreenTip(this));
         ControlImages large, small;

@@ -13,7 +13,8 @@ namespace Elegant.Ui
         Rectangle outer;
         string text;
         int editorWidth;
-        string level;
+        string level, minimumLevel;
+        int minimumWidth;
         internal bool Applying;
 
         internal EditorLabel(WF.Control editor)
@@ -28,14 +29,19 @@ namespace Elegant.Ui
         internal int EditorWidth { get => editorWidth; set { editorWidth = value; Reapply(); } }
         // a fixed informativeness level without a label (ComboBoxInformativenessLevel:ComboBox) shows the editor alone
         internal string Level { get => level; set { level = value; Reapply(); } }
-        bool Active => !string.IsNullOrEmpty(text) && (level == null || level.EndsWith("WithLabel")) && editorWidth > 0 && outer.Width > editorWidth && (editor.Dock == WF.DockStyle.None || editor.Dock == WF.DockStyle.Top);
+        // with no editor width, a minimum level that shows the label (TextBoxWithImageAndLabel) gives the label its text's width and the editor the rest
+        internal string MinimumLevel { get => minimumLevel; set { minimumLevel = value; Reapply(); } }
+        // the designer's minimum size bounds the whole control, label and editor
+        internal int MinimumWidth { set { minimumWidth = value; Reapply(); } }
+        int Width => editorWidth > 0 ? editorWidth : minimumLevel != null && minimumLevel.EndsWith("Label") && !string.IsNullOrEmpty(text) ? outer.Width - WF.TextRenderer.MeasureText(text, editor.Font).Width : 0;
+        bool Active => !string.IsNullOrEmpty(text) && (level == null || level.EndsWith("WithLabel")) && Width > 0 && outer.Width > Width && (editor.Dock == WF.DockStyle.None || editor.Dock == WF.DockStyle.Top);
 
         /// <summary>The bounds the editor takes when the whole control is asked to take r.</summary>
         internal Rectangle Inner(Rectangle r)
         {
-            if (Active && r.Width == editorWidth) r = new Rectangle(r.X - (outer.Width - editorWidth), r.Y, outer.Width, r.Height); // a move keeps the label
-            outer = r;
-            return Active ? new Rectangle(r.Right - editorWidth, r.Y, editorWidth, r.Height) : r;
+            if (Active && r.Width == Width) r = new Rectangle(r.X - (outer.Width - Width), r.Y, outer.Width, r.Height); // a move keeps the label
+            outer = new Rectangle(r.X, r.Y, System.Math.Max(r.Width, minimumWidth), r.Height);
+            return Active ? new Rectangle(outer.Right - Width, r.Y, Width, r.Height) : r;
         }
 
         /// <summary>Mono scales a form for its font (AutoScaleBaseSize) through ScaleCore, which takes the editor's bounds
@@ -43,7 +49,7 @@ namespace Elegant.Ui
         internal bool Scale(float dx, float dy)
         {
             if (!Active) return false;
-            editorWidth = (int)System.Math.Round(editorWidth * dx);
+            if (editorWidth > 0) editorWidth = (int)System.Math.Round(editorWidth * dx);
             outer = new Rectangle((int)System.Math.Round(outer.X * dx), (int)System.Math.Round(outer.Y * dy), (int)System.Math.Round(outer.Width * dx), outer.Height);
             Reapply();
             return true;
@@ -65,7 +71,7 @@ namespace Elegant.Ui
             if (label.Parent != editor.Parent) editor.Parent.Controls.Add(label);
             label.Text = text;
             label.Font = editor.Font;
-            label.Bounds = new Rectangle(outer.X, outer.Y, outer.Width - editorWidth, outer.Height);
+            label.Bounds = new Rectangle(outer.X, outer.Y, outer.Width - Width, outer.Height);
             label.Visible = editor.Visible;
             label.Enabled = editor.Enabled;
         }

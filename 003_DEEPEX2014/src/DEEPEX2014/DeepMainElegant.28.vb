@@ -26,7 +26,7 @@ Partial Public Class DeepMainElegant
                 Case Is = 1 '% of Passive with F
                     ' FR is read before the text is converted, so the Catch below can put the
                     ' stored value back when the conversion throws, e.g. on "abc" or an empty box.
-                    FR = Project3D.DesignSections(DS).Staging(0).MyWall.DFRP
+                    FR = Project3D.DesignSections(DS).Staging(0).MyWall.DFR_AP
                     CurrentPercent = RTXT_Wall1_Ddrive.Text
                     LePercent = 0
                     ReTo = 100
@@ -36,7 +36,7 @@ Partial Public Class DeepMainElegant
                         ReturnAdjustedValueToPercentage(CurrentPercent)
                     End If
                 Case Is = 2 'coefficient
-                    FR = Project3D.DesignSections(DS).Staging(0).MyWall.DFR
+                    FR = Project3D.DesignSections(DS).Staging(0).MyWall.DFR_A
                     CurrentPercent = RTXT_Wall1_Ddrive.Text
                     LePercent = 0
                     ReTo = 80
@@ -122,7 +122,7 @@ Partial Public Class DeepMainElegant
             For i = 0 To WallList.Count - 1
                 Select Case Project3D.DesignSections(DS).MyWall(WallList(i)).DFrictionType
                     Case Is = 1 '% of Passive with F
-                        FR = Project3D.DesignSections(DS).MyWall(WallList(i)).DFRP
+                        FR = Project3D.DesignSections(DS).MyWall(WallList(i)).DFR_AP
                         CurrentPercent = RTXT_Wall2_Drive.Text
                         LePercent = 0
                         ReTo = 100
@@ -136,7 +136,7 @@ Partial Public Class DeepMainElegant
 
                         End If
                     Case Is = 2 'coefficient
-                        FR = Project3D.DesignSections(DS).MyWall(WallList(i)).DFR
+                        FR = Project3D.DesignSections(DS).MyWall(WallList(i)).DFR_A
                         CurrentPercent = RTXT_Wall2_Drive.Text
                         LePercent = 0
                         ReTo = 80

@@ -484,7 +484,7 @@ Partial Class DeepMainElegant
         Me.BTN_CloseProgram = New Elegant.Ui.Button() With {.Name = "BTN_CloseProgram", .Text = "CloseProgram"}
         Me.RibbonGroup6 = New Elegant.Ui.RibbonGroup() With {.Name = "RibbonGroup6", .Text = "Wall checks"}
         Me.BTN_WhatIsNew = New Elegant.Ui.Button() With {.Name = "BTN_WhatIsNew", .Text = "What's New"}
-        Me.ProgressBar1 = New System.Windows.Forms.ProgressBar() With {.Name = "ProgressBar1", .Dock = System.Windows.Forms.DockStyle.Top}
+        Me.ProgressBar1 = New System.Windows.Forms.ProgressBar() With {.Name = "ProgressBar1", .Dock = System.Windows.Forms.DockStyle.Fill}
         Me.recentDocumentControl = New Elegant.Ui.RecentDocumentsControl() With {.Name = "recentDocumentControl"}
         Me.BTN_EditMaxPassivePressureLimit = New Elegant.Ui.Button() With {.Name = "BTN_EditMaxPassivePressureLimit", .Text = "Max Passive Pressure"}
         Me.Separator33 = New Elegant.Ui.Separator() With {.Name = "Separator33"}
@@ -2312,7 +2312,11 @@ Partial Class DeepMainElegant
         Me.SplitContainerCenter.Panel2.Controls.AddRange(New System.Windows.Forms.Control() {Me.TabControl4})
         Me.TabControl4.TabPages.AddRange(New System.Windows.Forms.TabPage() {Me.TabPage15, Me.TabPage16})
         Me.TabPage15.Controls.AddRange(New System.Windows.Forms.Control() {Me.TXT_Anal_PRG})
-        Me.TabPage16.Controls.AddRange(New System.Windows.Forms.Control() {Me.TXT_CalgMSG, Me.CHK_UseWall, Me.ProgressBar1, Me.Panel6})
+        ' The progress bar stands in a strip of its own height, so hiding it at the end of a run, while the Analysis Log
+        ' tab is shown, leaves the Messages box its size (a box resized on a hidden tab wraps its lines under its scroll bar).
+        Dim PAN_Progress As New System.Windows.Forms.Panel() With {.Name = "PAN_Progress", .Dock = System.Windows.Forms.DockStyle.Top, .Height = Me.ProgressBar1.Height}
+        PAN_Progress.Controls.Add(Me.ProgressBar1)
+        Me.TabPage16.Controls.AddRange(New System.Windows.Forms.Control() {Me.TXT_CalgMSG, Me.CHK_UseWall, PAN_Progress, Me.Panel6})
         Me.ButtonGroup2.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnCalcSelected, Me.btnCalcAll})
         Me.CNTM_Tab.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripMenuItem1})
         Me.CNTM_Right.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.CNTM_R_Add, Me.CNTM_R_Del, Me.CNTM_R_Act, Me.CNTM_R_Deact})

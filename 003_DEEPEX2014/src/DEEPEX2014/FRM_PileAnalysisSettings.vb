@@ -145,7 +145,12 @@ Public Class FRM_PileAnalysisSettings
         ' being in that unit.
         LAB_DX1.Text = Project3D.GeneralInfo.UnitD
 
-        ' Structural design code
+        ' Structural design code: the same list as the main window's UpdateCBX_PileSTRmethod,
+        ' "Default settings" first, then the codes
+        Me.CBX_PileSTRmethod.Items.Add("Default settings")
+        For I As Integer = 0 To PileSTRCodes.Count - 1
+            Me.CBX_PileSTRmethod.Items.Add(PileSTRCodes(I).Decribe)
+        Next
         Try
             ' Combo index is the code plus one, so code -1 shows as index 0 and code 2 as index 3.
             ' The save path subtracts one again. Any exception from setting the index is
