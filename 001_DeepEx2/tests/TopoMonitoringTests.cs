@@ -60,6 +60,24 @@ namespace DeepEx2.Tests
         }
 
         [Fact]
+        public void ReadingsSharingAPointName_MapToTheirOwnDates()
+        {
+            // one location read three times under its own name, listed out of date order
+            TopoMonitoring m = new TopoMonitoring();
+            m.ImportFromRaw(new List<sMonitoringPointRaw> {
+                Raw("P", "P", "2023-02-01", 10.3, 5, 1.8),
+                Raw("P", "P", "2023-01-01", 10, 5, 2),
+                Raw("P", "P", "2023-03-01", 10.5, 5, 2) });
+            TopoMeasurementSet p = Assert.Single(m.Measurements);
+
+            Assert.Equal(10.0, p.InitialPosition.x);
+            TopoMeasurementSet.sMonitoringPoint feb = Assert.Single(p.GetMeasurmentsBetweenTime(new DateTime(2023, 1, 15), new DateTime(2023, 2, 15)));
+            Assert.Equal(10.3, feb.x);
+            Assert.Equal(0.3, feb.Displacement.x, 9);
+            Assert.Equal(10.5, p.GetLastMeasurementBeforeTime(new DateTime(2023, 3, 15)).x);
+        }
+
+        [Fact]
         public void MeasurementsFromTopoPoints_GoToDefaultSet()
         {
             List<sMonitoringPointRaw> raw = Utils.MeasurementsFromTopoPoints(new List<sTopoPoint> {

@@ -66,9 +66,8 @@ namespace DeepEx2.Monitoring
             ConstructionTimeEvent firstEv = t.GetFirstEvent();
             if (firstEv != null)
             {
-                // The event is found by name, and GetPointByName returns the first match. If names
-                // repeat, the initial position may not be the earliest reading.
-                sTopoPoint initialPoint = this.GetPointByName(firstEv.Tag);
+                // The event is found by name and timestamp, as several readings may share a name.
+                sTopoPoint initialPoint = this.Points.Find(p => p.Name == firstEv.Tag && TopoMonitoring.ConvertStringToDate(p.TimeStamp, new CultureInfo("en-US")) == firstEv.TimeStamp);
                 if (initialPoint != null)
                 {
                     // If no point is dated, InitialPosition keeps its previous value, which is
@@ -81,7 +80,7 @@ namespace DeepEx2.Monitoring
         }
 
         /// <summary>
-        /// Events are inclusive at both ends. Each event maps to the first point sharing its name.
+        /// Events are inclusive at both ends. Each event maps to the first point sharing its name and timestamp.
         /// </summary>
         public List<sMonitoringPoint> GetMeasurmentsBetweenTime(DateTime startTime, DateTime endTime)
         {
@@ -93,7 +92,7 @@ namespace DeepEx2.Monitoring
             {
                 foreach (sTopoPoint p in Points)
                 {
-                    if (p.Name == c.Tag)
+                    if (p.Name == c.Tag && TopoMonitoring.ConvertStringToDate(p.TimeStamp, new CultureInfo("en-US")) == c.TimeStamp)
                     {
                         sMonitoringPoint mp = new sMonitoringPoint(p);
                         mp.Time = c.TimeStamp;
@@ -119,7 +118,7 @@ namespace DeepEx2.Monitoring
             {
                 foreach (sTopoPoint p in Points)
                 {
-                    if (p.Name == c.Tag)
+                    if (p.Name == c.Tag && TopoMonitoring.ConvertStringToDate(p.TimeStamp, new CultureInfo("en-US")) == c.TimeStamp)
                     {
                         sMonitoringPoint mp = new sMonitoringPoint(p);
                         mp.Time = c.TimeStamp;
