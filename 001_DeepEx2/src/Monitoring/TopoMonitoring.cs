@@ -151,12 +151,12 @@ namespace DeepEx2.Monitoring
         }
 
         /// <summary>
-        /// cultureInfo is ignored, so TryParse uses the current thread culture. An unparsable
+        /// TryParse uses the given cultureInfo. An unparsable
         /// string gives DateTime.MinValue, which callers treat as "no date".
         /// </summary>
         public static DateTime ConvertStringToDate(string TimeStamp, CultureInfo cultureInfo)
         {
-            if (DateTime.TryParse(TimeStamp, out DateTime parsedDate))
+            if (DateTime.TryParse(TimeStamp, cultureInfo, DateTimeStyles.None, out DateTime parsedDate))
             {
                 return parsedDate;
             }
