@@ -37,10 +37,9 @@ namespace DeepEx2
 
                 Double currRad1 = radius1;
 
-                // The sum of distances equals the length only when the point lies on the segment;
-                // rounding can make it slightly larger and skip the taper. For example, a point 2
-                // along an axis of length 8 with end radius 1 gets radius 0.25.
-                if (distToStart1 + distToEnd1 <= slope1)
+                // The point lies on the segment when neither distance exceeds the length. For
+                // example, a point 2 along an axis of length 8 with end radius 1 gets radius 0.25.
+                if (distToStart1 <= slope1 && distToEnd1 <= slope1)
                 {
                     if (slope1 > 0.0)
                     {
@@ -55,7 +54,7 @@ namespace DeepEx2
 
                 Double currRad2 = radius2;
 
-                if (distToStart2 + distToEnd2 <= slope2)
+                if (distToStart2 <= slope2 && distToEnd2 <= slope2)
                 {
                     if (slope2 > 0.0)
                     {
@@ -101,7 +100,7 @@ namespace DeepEx2
             Double distToEnd = end.DistanceToVertex3D(conePoint);
 
             // A projection beyond either end of the segment returns false.
-            if (distToStart + distToEnd <= slope)
+            if (distToStart <= slope && distToEnd <= slope)
             {
                 Double currRad = radius;
 
@@ -190,7 +189,7 @@ namespace DeepEx2
                     }
                     // If no lower row has a non-zero value, the system is singular (parallel
                     // lines), and null is returned.
-                    if (equ[j, i] != 0)
+                    if (j < rc && equ[j, i] != 0)
                     {
                         double[] temp = new double[rc + 1];
                         for (int k = 0; k < rc + 1; ++k)
