@@ -77,8 +77,8 @@ namespace ValriLix.Projections
         }
 
         /// <summary>
-        /// Here z comes from the transformed array, which starts at 0.0, so output z is whatever
-        /// the transform yields, not the input height.
+        /// Height is taken from the input point, not from the transformed z, so elevations keep
+        /// their source values.
         /// </summary>
         public static List<sVector3> ReprojectList(List<sVector3> points, ProjectionInfo fromSystem, ProjectionInfo toSystem)
         {
@@ -92,7 +92,7 @@ namespace ValriLix.Projections
             for (int i = 0; i <= z.Length - 1; i++)
             {
                 // Reads pair i at offsets 2i and 2i+1 of the interleaved array.
-                outPoints.Add(new sVector3(xy[count], xy[count + 1], z[i]));
+                outPoints.Add(new sVector3(xy[count], xy[count + 1], points[i].z));
                 count += 2;
             }
 

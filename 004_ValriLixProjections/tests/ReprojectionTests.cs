@@ -23,11 +23,12 @@ public class ReprojectionTests
         Assert.Equal(737170.853, utm.x, 0);
         Assert.Equal(4205926.043, utm.y, 0);
 
-        var grid = new List<sVector3> { new sVector3(475000, 4205000) };
+        var grid = new List<sVector3> { new sVector3(475000, 4205000, 35.0) };
         foreach (sVector3 wgs in new[] { Reprojection.Reproject_EGSA_2_WGS84(grid)[0], Reprojection.ReprojectListFromEsriString(grid, GreekGridEsri, 4326)[0] })
         {
             Assert.Equal(23.71697801, wgs.x, 5);
             Assert.Equal(37.99490872, wgs.y, 5);
+            Assert.Equal(35.0, wgs.z); // height kept from the input
         }
     }
 
