@@ -71,8 +71,7 @@ namespace DeepEx2
 
         public static Vertex Cross(Vertex a, Vertex b)
         {
-            Vertex r = new Vertex((a.y * b.z) - (a.z * b.y), (a.z * b.x) - (a.x * b.z), (a.x * b.y) - (a.y * b.x));
-            return r;
+            return new Vertex((a.y * b.z) - (a.z * b.y), (a.z * b.x) - (a.x * b.z), (a.x * b.y) - (a.y * b.x));
         }
 
         public static double Dot(Vertex a, Vertex b)

@@ -33,8 +33,7 @@ namespace ValriLix.Projections
         {
             // Opens the file through DotSpatial; a missing or unreadable file surfaces as the
             // library's exception.
-            IFeatureSet fs = FeatureSet.OpenFile(fname);
-            return fs;
+            return FeatureSet.OpenFile(fname);
         }
 
         public static ShapefileContent ReadShapefileGeometry(string fname)
