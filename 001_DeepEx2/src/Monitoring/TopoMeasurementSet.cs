@@ -161,7 +161,7 @@ namespace DeepEx2.Monitoring
         /// </summary>
         public sVector3 GetDisplacementVector(sTopoPoint pt)
         {
-            return  (sVector3)pt - this.InitialPosition;
+            return  pt - this.InitialPosition;
         }
 
         /// <summary>
