@@ -66,12 +66,12 @@ namespace ValriLix.Projections
         /// </summary>
         public static ProjectionInfo GetProjectionInfoEGSA()
         {
-            return ProjectionInfo.FromEpsgCode(2100);
+            return ProjectionInfo.FromEpsgCode(EPSG_EGSA);
         }
 
         public static ProjectionInfo GetProjectionInfoWGS84()
         {       // See https://spatialreference.org/ref/epsg/4326/
-            return ProjectionInfo.FromEpsgCode(4326);
+            return ProjectionInfo.FromEpsgCode(EPSG_WGS84);
         }
 
         public static ProjectionInfo GetProjectionInfoWebMercator()
