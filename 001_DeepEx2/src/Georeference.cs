@@ -34,8 +34,8 @@ namespace DeepEx2
             else
             {
                 // Converts an angle from X to an azimuth-style turn: an angle of 90 gives 0
-                // degrees, so no rotation. Mended: that azimuth (90 - Rotation) is negated like
-                // the one above, else an angle from X turned the site the wrong way round.
+                // degrees, so no rotation. That azimuth (90 - Rotation) is negated like the one
+                // above, so an angle from X turns the site the same way round.
                 lcoordsZeroedRotatedToWorld = sVector3.RotateDeg2D(lcoordsZeroed, this.Rotation - 90.0);
             }
 
@@ -55,7 +55,7 @@ namespace DeepEx2
             }
             else
             {
-                // Mended with the line above: the inverse turn.
+                // The inverse of the turn above.
                 worldCoordsZeroedRotatedToLocal = sVector3.RotateDeg2D(worldCoordsZeroed, 90.0 - this.Rotation);
             }
             sVector3 localCoords = worldCoordsZeroedRotatedToLocal + this.Origin;

@@ -80,7 +80,7 @@ namespace DeepEx2.TimeEvents
                 }
                 else
                 {
-                    // Mended: returned eff, the first event after endTime, not the last one before.
+                    // The last event before endTime, not eff, the first one after it.
                     return lastEvnt;
                 }
             }
