@@ -551,20 +551,19 @@ Partial Module MOD_RT_WALL
         Dim MinX As Double = MyG.ScaleX
         Dim MinZ As Double = MyG.ScaleY
         N = R.x.GetUpperBound(0)
-        Dim xmin As Double = R.x(0), xmax As Double = R.x(0), ymax As Double = R.y(0), ymin As Double = R.y(0)
+        Dim xmin As Double = R.x(0), xmax As Double = R.x(0), ymin As Double = R.y(0), ymax As Double = R.y(0)
         Dim Xs0, Zt0, Xd0, Zd0, U, W, Ut, Wt As Double
         'TROVO LE COORDINATE Minime e Massime
         For I = 1 To N
             xmin = Math.Min(xmin, R.x(I))
             xmax = Math.Max(xmax, R.x(I))
-            ' Despite the names, ymax ends as the smallest y and ymin as the largest.
-            ymax = Math.Min(ymax, R.y(I))
-            ymin = Math.Max(ymin, R.y(I))
+            ymin = Math.Min(ymin, R.y(I))
+            ymax = Math.Max(ymax, R.y(I))
         Next
         ' Elevations grow upward while pixels grow downward, so Zt0 is the bottom of the outline
         ' on screen and Zd0 the top.
-        Zt0 = Zo + (MyG.Ymax - ymax) * MinZ
-        Zd0 = Zo + (MyG.Ymax - ymin) * MinZ
+        Zt0 = Zo + (MyG.Ymax - ymin) * MinZ
+        Zd0 = Zo + (MyG.Ymax - ymax) * MinZ
 
         Xs0 = Xo + (xmin - MyG.Xmin) * MinX
         Xd0 = Xo + (xmax - MyG.Xmin) * MinX
