@@ -547,9 +547,8 @@ Partial Module MOD_RT_WALL
         Dim MYTEXT As String
         Dim I, N As Integer
         Dim Ws As Double
-        ' MinX and MinZ hold the horizontal and vertical scales, not minimum values.
-        Dim MinX As Double = MyG.ScaleX
-        Dim MinZ As Double = MyG.ScaleY
+        Dim ScaleX As Double = MyG.ScaleX
+        Dim ScaleZ As Double = MyG.ScaleY
         N = R.x.GetUpperBound(0)
         Dim xmin As Double = R.x(0), xmax As Double = R.x(0), ymin As Double = R.y(0), ymax As Double = R.y(0)
         Dim Xs0, Zt0, Xd0, Zd0, U, W, Ut, Wt As Double
@@ -562,11 +561,11 @@ Partial Module MOD_RT_WALL
         Next
         ' Elevations grow upward while pixels grow downward, so Zt0 is the bottom of the outline
         ' on screen and Zd0 the top.
-        Zt0 = Zo + (MyG.Ymax - ymin) * MinZ
-        Zd0 = Zo + (MyG.Ymax - ymax) * MinZ
+        Zt0 = Zo + (MyG.Ymax - ymin) * ScaleZ
+        Zd0 = Zo + (MyG.Ymax - ymax) * ScaleZ
 
-        Xs0 = Xo + (xmin - MyG.Xmin) * MinX
-        Xd0 = Xo + (xmax - MyG.Xmin) * MinX
+        Xs0 = Xo + (xmin - MyG.Xmin) * ScaleX
+        Xd0 = Xo + (xmax - MyG.Xmin) * ScaleX
         ' Dimension lines sit 20 pixels outside the box: U on the left, W on the right, Wt below
         ' and Ut above.
         U = Xs0 - 20
@@ -580,8 +579,8 @@ Partial Module MOD_RT_WALL
                 ' Horizontal runs that end above the first point are dimensioned above the
                 ' outline, and the rest below it.
                 If R.y(I + 1) > R.y(0) Then
-                    xs = Xo + (R.x(I) - MyG.Xmin) * MinX
-                    xd = Xo + (R.x(I + 1) - MyG.Xmin) * MinX
+                    xs = Xo + (R.x(I) - MyG.Xmin) * ScaleX
+                    xd = Xo + (R.x(I + 1) - MyG.Xmin) * ScaleX
                     Ws = Math.Abs(R.x(I) - R.x(I + 1))
                     ' Steps shorter than 15 pixels get no dimension.
                     If Abs(xs - xd) > 15 Then
@@ -591,8 +590,8 @@ Partial Module MOD_RT_WALL
                         Call DrawDimension(g, xd, Ut, xs, Ut, 10, -1, MYTEXT, Color.Red, MyFont)
                     End If
                 Else
-                    xs = Xo + (R.x(I) - MyG.Xmin) * MinX
-                    xd = Xo + (R.x(I + 1) - MyG.Xmin) * MinX
+                    xs = Xo + (R.x(I) - MyG.Xmin) * ScaleX
+                    xd = Xo + (R.x(I + 1) - MyG.Xmin) * ScaleX
                     Ws = Math.Abs(R.x(I) - R.x(I + 1))
                     If Abs(xs - xd) > 15 Then
                         MYTEXT = Round(Ws, 2) & " " & MyI.UnitL
@@ -605,16 +604,16 @@ Partial Module MOD_RT_WALL
             If Round(R.y(I), 3) <> Round(R.y(I + 1), 3) Then
                 ' Rising steps are dimensioned on the left side and falling steps on the right.
                 If R.y(I + 1) > R.y(I) Then
-                    zt = Zo + (MyG.Ymax - R.y(I)) * MinZ
-                    zd = Zo + (MyG.Ymax - R.y(I + 1)) * MinZ
+                    zt = Zo + (MyG.Ymax - R.y(I)) * ScaleZ
+                    zd = Zo + (MyG.Ymax - R.y(I + 1)) * ScaleZ
                     If Abs(zt - zd) > 15 Then
                         Ws = Math.Abs(R.y(I) - R.y(I + 1))
                         MYTEXT = Round(Ws, 2) & " " & MyI.UnitL
                         Call DrawDimension(g, U, zt, U, zd, 10, 0, MYTEXT, Color.Red, MyFont)
                     End If
                 Else
-                    zt = Zo + (MyG.Ymax - R.y(I)) * MinZ
-                    zd = Zo + (MyG.Ymax - R.y(I + 1)) * MinZ
+                    zt = Zo + (MyG.Ymax - R.y(I)) * ScaleZ
+                    zd = Zo + (MyG.Ymax - R.y(I + 1)) * ScaleZ
                     If Abs(zt - zd) > 15 Then
                         Ws = Math.Abs(R.y(I) - R.y(I + 1))
                         MYTEXT = Round(Ws, 2) & " " & MyI.UnitL
