@@ -245,10 +245,8 @@ Partial Public Class FRM_TunnelSec
             ' comes from chord b and rise rCirc. Example: b = 6, rCirc = 3 gives R = 36/24 + 1.5 =
             ' 3, a half circle centred at wall-top height.
             Dim R As Double = b ^ 2 / (8 * rCirc) + rCirc / 2 'exact radius of arc
-            Dim ycenter As Double = 0 'x coordinate of center of arc
-            ' Despite the names, ycenter is added to the x values below and xcenter to the y
-            ' values, so xcenter is the height of the arc centre.
-            Dim xcenter As Double = H + rCirc - R 'y coordinate of center of arc
+            Dim xcenter As Double = 0 'x coordinate of center of arc
+            Dim ycenter As Double = H + rCirc - R 'y coordinate of center of arc
             ' The sweep runs from pi/2 + angle down to pi/2 - angle, left wall top to right wall
             ' top. With R = rCirc, angle is pi/2 and the sweep is pi to 0.
             Dim angle As Double = Math.PI / 2 - Math.Atan2(R - rCirc, b / 2) 'defined so that pi/2 - angle is angle from y axis of arc to point where arc meets crown.
@@ -256,8 +254,8 @@ Partial Public Class FRM_TunnelSec
             ' The loop is inclusive, so 61 nodes are added and both end points land on the wall
             ' tops.
             For i As Integer = 0 To nPoints
-                Dim xchoice As Double = ycenter + R * Math.Cos(Math.PI / 2 + angle - i / nPoints * (2 * angle))
-                Dim ychoice As Double = xcenter + R * Math.Sin(Math.PI / 2 + angle - i / nPoints * (2 * angle))
+                Dim xchoice As Double = xcenter + R * Math.Cos(Math.PI / 2 + angle - i / nPoints * (2 * angle))
+                Dim ychoice As Double = ycenter + R * Math.Sin(Math.PI / 2 + angle - i / nPoints * (2 * angle))
                 segment2.actualsegment.n.Add(New MeshNode(1, xchoice, ychoice, 0))
             Next
             'back to drawing the section
