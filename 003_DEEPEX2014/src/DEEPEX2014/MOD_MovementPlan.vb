@@ -340,7 +340,7 @@ Public Module MOD_MovementPlan
         Public Sub DrawGradientBarPixel(ByRef g As Graphics, ByRef Height As Int32, ByRef gradient As ColorGradient, width As Int32, ByRef Xo As Int32, ByRef Yo As Int32, ByVal TITLE As String)
             If DIV <= 0.0 Then Exit Sub
             'CHECK FOR UNITS DEFINED
-            Dim x0, x1, y, y0, y1 As Int32
+            Dim x0, x1, y, y0, x2 As Int32
             Dim dv As Double = (MaxVal - MinVal)
             ' A Double compared with Nothing is compared with 0, so a flat range exits before the
             ' division below.
@@ -355,12 +355,11 @@ Public Module MOD_MovementPlan
             x0 = Xo
             x1 = Xo + width
             y = Yo
-            ' Despite its name, y1 is an x coordinate: the tick ends 5 px right of the bar, and
-            ' labels start 3 px after that.
-            y1 = x1 + 5
-            g.DrawLine(Pens.Black, x1, y, y1, y)
+            ' The tick ends at x2, 5 px right of the bar, and labels start 3 px after that.
+            x2 = x1 + 5
+            g.DrawLine(Pens.Black, x1, y, x2, y)
 
-            Dim xTxt As Int32 = y1 + 3
+            Dim xTxt As Int32 = x2 + 3
             Dim yTxt As Int32 = y - TxtSz / 2
 
             Dim TXT1 = Math.Round(MinVal, Dig)
@@ -382,7 +381,7 @@ Public Module MOD_MovementPlan
                 g.FillPath(New SolidBrush(gradient.InterpolateColor(pHeight - DIV)), gpr)
                 g.DrawPath(Pens.Black, gpr)
 
-                g.DrawLine(Pens.Black, x1, y0, y1, y0)
+                g.DrawLine(Pens.Black, x1, y0, x2, y0)
 
                 ' A label is drawn only when it would clear the previous one. Thin bands lose
                 ' their labels but keep their ticks.
