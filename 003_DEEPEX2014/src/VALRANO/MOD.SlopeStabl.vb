@@ -393,7 +393,7 @@ fine:
 
             Dim MyString As String
             Dim i As Integer
-            Dim LL, LR, Myx2, MyY2, MyYrow, MyH2, MyDeltaX, MyDeltaX2 As Integer
+            Dim LL, LR, Myx2, MyXlabel, MyYrow, MyH2, MyDeltaX, MyDeltaX2 As Integer
             Dim myval As Double
             Dim max As Double = 1.5
             Dim min As Double
@@ -411,8 +411,8 @@ fine:
                 LL = ddd
                 Myx2 = MyX
                 LR = MyW
-                ' Despite its name, MyY2 is the x position of the labels, 5 px right of the bar.
-                MyY2 = MyX + MyW + 5
+                ' The labels stand 5 px right of the bar.
+                MyXlabel = MyX + MyW + 5
                 ' Row height in pixels; MyH is split evenly over the rows.
                 MyH2 = CInt(MyH / LL)
                 MyDeltaX = 1
@@ -442,7 +442,7 @@ fine:
                     MyString = CStr(Round(min + i * Delta, 2))
                     MyDeltaX2 = MyDeltaX2 + 1
                     If MyDeltaX2 = MyDeltaX Then
-                        g.DrawString(MyString, MyFont, MyBRUSHt, MyY2, MyYrow - 5)
+                        g.DrawString(MyString, MyFont, MyBRUSHt, MyXlabel, MyYrow - 5)
                         g.DrawLine(MyPEN, Myx2 + LR, MyYrow, Myx2 + LR + 5, MyYrow)
                         MyDeltaX2 = 0
                     End If
@@ -453,7 +453,7 @@ fine:
                 Else
                     MyString = "<=" & CStr(Round(max, 2))
                 End If
-                g.DrawString(MyString, MyFont, MyBRUSHt, MyY2, MyY + MyH - 5)
+                g.DrawString(MyString, MyFont, MyBRUSHt, MyXlabel, MyY + MyH - 5)
                 'W
                 g.DrawString(myTitle, MyFont, MyBRUSHt, MyX - 5, MyY - 20)
             Catch ex As Exception
