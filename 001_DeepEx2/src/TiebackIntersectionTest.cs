@@ -82,10 +82,10 @@ namespace DeepEx2
         }
 
         /// <summary>
-        /// Despite its name, it returns true when pnt is within radius plus clearance of the cone
-        /// axis, so true means the clearance is violated.
+        /// Returns true when pnt is within radius plus clearance of the cone axis, that is, when
+        /// the clearance is violated.
         /// </summary>
-        public static Boolean PointHasClearanceFromCone(Vertex origin, Vertex end, Double radius, Vertex pnt, Double clearance)
+        public static Boolean PointLacksClearanceFromCone(Vertex origin, Vertex end, Double radius, Vertex pnt, Double clearance)
         {
             Vertex planeLine = (pnt - origin);
             Vertex planeLineNorm = (end - origin);

@@ -39,15 +39,15 @@ namespace DeepEx2.Tests
             Assert.True(TiebackIntersectionTest.ConesIntersect(o1, e1, 2, new Vertex(0, -4, 1.5), new Vertex(8, 4, 1.5), 2));
 
             // true means the point lies within cone radius (1 at x=5) plus clearance
-            Assert.True(TiebackIntersectionTest.PointHasClearanceFromCone(o1, e1, 2, new Vertex(5, 1.4, 0), 0.5));
-            Assert.False(TiebackIntersectionTest.PointHasClearanceFromCone(o1, e1, 2, new Vertex(5, 1.6, 0), 0.5));
-            Assert.False(TiebackIntersectionTest.PointHasClearanceFromCone(o1, e1, 2, new Vertex(11, 0, 0), 0.5));
+            Assert.True(TiebackIntersectionTest.PointLacksClearanceFromCone(o1, e1, 2, new Vertex(5, 1.4, 0), 0.5));
+            Assert.False(TiebackIntersectionTest.PointLacksClearanceFromCone(o1, e1, 2, new Vertex(5, 1.6, 0), 0.5));
+            Assert.False(TiebackIntersectionTest.PointLacksClearanceFromCone(o1, e1, 2, new Vertex(11, 0, 0), 0.5));
 
             // inclined tieback of length 10: axis points 2.6 apart with local radii 0.36 + 1.0, so
             // the taper applies however the distances round; a zero-length tieback meets nothing
             Vertex e2 = new Vertex(8, 0, -6);
             Assert.False(TiebackIntersectionTest.ConesIntersect(o1, e2, 2, new Vertex(3, -6, 1), new Vertex(3, 6, 1), 2));
-            Assert.True(TiebackIntersectionTest.PointHasClearanceFromCone(o1, e2, 2, new Vertex(3, 0, 1), 2.5));
+            Assert.True(TiebackIntersectionTest.PointLacksClearanceFromCone(o1, e2, 2, new Vertex(3, 0, 1), 2.5));
             Assert.False(TiebackIntersectionTest.ConesIntersect(o1, e1, 2, new Vertex(5, 10, 0), new Vertex(5, 10, 0), 2));
         }
     }
