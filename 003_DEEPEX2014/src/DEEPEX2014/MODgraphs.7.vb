@@ -13,9 +13,8 @@ Partial Module MODgraphs
     ''' </summary>
     Public Sub DrawDimensionAngle(ByRef g As System.Drawing.Graphics, x0 As Double, y0 As Double, x1 As Double, y1 As Double, x2 As Double, y2 As Double, ByVal MyThickness As Integer, ByVal MyTick As Double, MyOffset As Double, ByVal MyText As String, ByVal MyColor As Color)
         Try
-            ' Despite its name, PI is the arc step of π/36 (5°), not π. The arc is drawn as
-            ' straight chords, so a 90° arc takes about 18 of them.
-            Dim PI As Double = Math.PI / 36 '5 grad
+            ' The arc is drawn as straight chords of π/36 (5°), so a 90° arc takes about 18 of them.
+            Dim ArcStep As Double = Math.PI / 36 '5 grad
             ' Acos only returns 0..π, so the sign of y is applied below to reach the full turn. A
             ' point equal to the centre gives 0/0 = NaN here, and nothing sensible is drawn.
             Dim THETA0 As Double = Math.Acos((x1 - x0) / (((x1 - x0) ^ 2 + (y1 - y0) ^ 2) ^ 0.5))
@@ -108,21 +107,21 @@ Partial Module MODgraphs
             Dim Pen3T1 As New System.Drawing.Point
             Dim Pen4T1 As New System.Drawing.Point
 
-            ' The end value THETA1 − PI is evaluated once. An arc shorter than 5° skips the loop
+            ' The end value THETA1 − ArcStep is evaluated once. An arc shorter than 5° skips the loop
             ' entirely.
-            For THETA2 = THETA0 To THETA1 - PI Step PI
+            For THETA2 = THETA0 To THETA1 - ArcStep Step ArcStep
                 ' Assigning a Double to Point.X rounds to the nearest whole pixel, so chord ends
                 ' snap to integers.
                 Pen0.X = x0 + MyOffset * Math.Cos(THETA2)
                 Pen0.Y = y0 + MyOffset * Math.Sin(THETA2)
-                Pen0p1.X = x0 + MyOffset * Math.Cos(THETA2 + PI)
-                Pen0p1.Y = y0 + MyOffset * Math.Sin(THETA2 + PI)
+                Pen0p1.X = x0 + MyOffset * Math.Cos(THETA2 + ArcStep)
+                Pen0p1.Y = y0 + MyOffset * Math.Sin(THETA2 + ArcStep)
                 g.DrawLine(myPen, Pen0, Pen0p1)
             Next
             ' The closing chord always spans a full 5° ending exactly at THETA1. It can overlap
             ' the last looped chord, and for arcs under 5° it starts before THETA0.
-            Pen0.X = x0 + MyOffset * Math.Cos(THETA1 - PI)
-            Pen0.Y = y0 + MyOffset * Math.Sin(THETA1 - PI)
+            Pen0.X = x0 + MyOffset * Math.Cos(THETA1 - ArcStep)
+            Pen0.Y = y0 + MyOffset * Math.Sin(THETA1 - ArcStep)
             Pen0p1.X = x0 + MyOffset * Math.Cos(THETA1)
             Pen0p1.Y = y0 + MyOffset * Math.Sin(THETA1)
             g.DrawLine(myPen, Pen0, Pen0p1)
