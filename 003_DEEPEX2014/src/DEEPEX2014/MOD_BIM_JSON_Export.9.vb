@@ -194,10 +194,9 @@ Partial Module MOD_BIM_JSON_Export
             ' === OPENING (if specified) ===
             If PLATE.HasOpening AndAlso PLATE.Dopen > 0 Then
 
-                ' Despite its name, this holds the radius, which is half of Dopen after unit
-                ' conversion. IFCCIRCLEPROFILEDEF takes a radius. Example: Dopen 0.05 with convDX
-                ' 1 gives 0.025.
-                Dim openingDiameter As Double = PLATE.Dopen * convDX / 2 ' Diameter to radius conversion
+                ' The radius is half of Dopen after unit conversion. IFCCIRCLEPROFILEDEF takes a
+                ' radius. Example: Dopen 0.05 with convDX 1 gives 0.025.
+                Dim openingRadius As Double = PLATE.Dopen * convDX / 2 ' Diameter to radius conversion
 
                 ' Create 2D profile for circular opening
                 ifcContent.AppendLine(String.Format("#{0}= IFCCARTESIANPOINT((0.0,0.0));", entityId))
@@ -211,7 +210,7 @@ Partial Module MOD_BIM_JSON_Export
 
                 ifcContent.AppendLine(String.Format("#{0}= IFCCIRCLEPROFILEDEF(.AREA.,'Opening',#{1},{2});",
                                        entityId, openingProfilePositionId,
-                                       openingDiameter.ToString("F6")))
+                                       openingRadius.ToString("F6")))
                 Dim openingProfileId As Integer = entityId
                 entityId += 1
 
