@@ -98,7 +98,7 @@ Public Module MOD_BuildingDamage
                                 ByRef xB1 As Double, ByRef xB2 As Double, ByRef Hfloors As Double, ByRef BuildingType As Integer, ByRef eCrit As Double,
                                 ByRef RES As Building_SettlementDamage, ByRef RES_SETL As BuildingWallStageSettlement, ByRef MyI As ProjectInformation, ByRef MyPT() As NODE)
 
-            Dim gamaMaxDEG As Double
+            Dim gamaMaxRAD As Double
             Dim NS As Integer
             Dim gamaMax As Double
             Dim S2 As Double
@@ -192,10 +192,10 @@ Public Module MOD_BuildingDamage
             ' which is added to the bending strain TbarREAL.
             deltaX = (RES_SETL.MyDH(j) - RES_SETL.MyDH(NS)) / LS
             TbarPrime = TbarREAL + deltaX
-            ' The result is in radians despite the name, and Cos and Sin below take it as radians.
+            ' The result is in radians, and Cos and Sin below take it as radians.
             ' With deltaX = 0 it becomes ±π/4. If thetaREAL is also 0 it is NaN, which carries
             ' through Lcrack into cPreal and is reset to 0 further down.
-            gamaMaxDEG = Math.Atan(thetaREAL / deltaX) / 2.0
+            gamaMaxRAD = Math.Atan(thetaREAL / deltaX) / 2.0
             ' Load-bearing and steel walls take half of thetaREAL. Concrete frames take 1.5 times
             ' the end-to-end settlement slope minus the local gradient g at the reference end.
             ' Lcrack is the shorter of the diagonal over half the span (the full span for steel)
@@ -204,18 +204,18 @@ Public Module MOD_BuildingDamage
             Select Case BuildingType
                 Case BuildingType_LoadBearingWall
                     gammaMax = thetaREAL / 2
-                    Lcrack = Math.Min((0.5 * LS) / (Math.Cos(gamaMaxDEG)), Hfloors / (Math.Sin(gamaMaxDEG)))
+                    Lcrack = Math.Min((0.5 * LS) / (Math.Cos(gamaMaxRAD)), Hfloors / (Math.Sin(gamaMaxRAD)))
                     Lcrack = Math.Abs(Lcrack)
                 Case BuildingType_ConcreteFramesInFillWalls
                     ' For example, MyDZ(j) = 0.03, MyDZ(NS) = 0.01 and MyL = 20 give 1.5 × 0.001 =
                     ' 0.0015, before g(j) is subtracted.
                     gammaMax = 1.5 * (RES_SETL.MyDZ(j) - RES_SETL.MyDZ(NS)) / MyL
                     gammaMax -= RES_SETL.g(j)
-                    Lcrack = Math.Min((0.5 * LS) / (Math.Cos(gamaMaxDEG)), Hfloors / (Math.Sin(gamaMaxDEG)))
+                    Lcrack = Math.Min((0.5 * LS) / (Math.Cos(gamaMaxRAD)), Hfloors / (Math.Sin(gamaMaxRAD)))
                     Lcrack = Math.Abs(Lcrack)
                 Case BuildingType_SteelFramesInFillWalls
                     gammaMax = thetaREAL / 2
-                    Lcrack = Math.Min((LS) / (Math.Cos(gamaMaxDEG)), Hfloors / (Math.Sin(gamaMaxDEG)))
+                    Lcrack = Math.Min((LS) / (Math.Cos(gamaMaxRAD)), Hfloors / (Math.Sin(gamaMaxRAD)))
                     Lcrack = Math.Abs(Lcrack)
             End Select
 
