@@ -458,17 +458,17 @@ Partial Module Reports
             If ForceYTitleAxis Then MyCurveName = c.YAxisTitle & "." & MyN
 
 
-            Dim lpikk As New correlationControl.GraphCurve(MyCurveName, MyColor, sx, sy)
-            lpikk.Width = 2
+            Dim MyCurve As New correlationControl.GraphCurve(MyCurveName, MyColor, sx, sy)
+            MyCurve.Width = 2
 
             ' MarkStyle is cast to ZedGraph's SymbolType enum, so it must be one of that enum's
             ' values.
-            lpikk.Symbol = CType(MarkStyle, ZedGraph.SymbolType)
-            lpikk.ShowMarker = True
+            MyCurve.Symbol = CType(MarkStyle, ZedGraph.SymbolType)
+            MyCurve.ShowMarker = True
 
 
             c.SymbolSize = 6
-            c.addCurve(lpikk)
+            c.addCurve(MyCurve)
             ' Only type 1 is drawn with the Y axis reversed. The other types reset it, because the
             ' picker can be reused.
             If MyType = 1 Then
