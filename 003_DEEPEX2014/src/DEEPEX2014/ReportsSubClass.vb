@@ -440,7 +440,7 @@ Partial Module Reports
                         e18 = Show_WallRatiosAsDiagrams
                         Dim axx = ShowAxes
                         Dim grr = ShowGrid
-                        Dim slgeendd = ShowResultLegend
+                        Dim legendd = ShowResultLegend
 
                         Show_Soil_CF = False
                         Show_XY = False
@@ -579,7 +579,7 @@ skpN1:
                         Show_WallRatiosAsDiagrams = e18
                         ShowAxes = axx
                         ShowGrid = grr
-                        ShowResultLegend = slgeendd
+                        ShowResultLegend = legendd
 
                         ' The image goes back to NewImageSize and is then rotated 270 degrees, so
                         ' a 750 x 600 image lands on the page as 600 x 750.
