@@ -21,9 +21,9 @@ Public Class FormHandlersTests
     Public Sub New()
         ModMain.VersionRelease = False
         Dim main = Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(DeepMainElegant))
-        Dim Call1 = Sub(n As String, args0 As Object()) GetType(DeepMainElegant).GetMethod(n, BF).Invoke(main, args0)
+        Dim CallMain = Sub(n As String, args As Object()) GetType(DeepMainElegant).GetMethod(n, BF).Invoke(main, args)
         ' once only: a second call would put the folder before the solver's folder again
-        If Not FoldersSet Then Call1("SetParentAndOtherDirectories", {})
+        If Not FoldersSet Then CallMain("SetParentAndOtherDirectories", {})
         FoldersSet = True
         ' the folder above bin, as the start takes it (the runner shadow-copies the assembly)
         Dim dir = IO.Path.GetDirectoryName(New Uri(GetType(FormHandlersTests).Assembly.CodeBase).LocalPath)
@@ -39,7 +39,7 @@ Public Class FormHandlersTests
         P.DesignSections = {New MOD_DesignSectionClass.DesignSection}
         Dim a As Object() = {P.DesignSections, True, False, P}
         Dim closer = CloseMessageBoxes()
-        Call1("CreateNewProject", a)
+        CallMain("CreateNewProject", a)
         closer.Dispose()
         P.DesignSections = a(0)
     End Sub
