@@ -152,7 +152,7 @@ Partial Module MODgraphs
         Dim PenP1 As Pen, PenP2 As Pen, PenP3 As Pen
         Dim ScaleX As Double = MyG.ScaleX ' number of pixels per unit (1. =1 inch=96 pixels)
         Dim ScaleY As Double = MyG.ScaleY
-        Dim Xp1 As Integer, Yp1 As Integer, Xmin As Integer, XpixEndHorizScale As Integer
+        Dim Xp1 As Integer, Yp1 As Integer, XpAxisEnd As Integer, XpixEndHorizScale As Integer
         Dim Ymin As Integer, Xp2 As Integer, YpixEndVertScale As Integer, Yp2 As Integer, Xp3 As Integer, Yp3 As Integer, Xmax As Integer, Ymax As Integer
         Dim Yinv As Integer, YinvMin As Integer, YInvMax As Integer, YVminInv As Integer
         Dim Xtitle As String
@@ -183,16 +183,16 @@ Partial Module MODgraphs
             'normally from left to right
             Xp1 = CInt(Xo)
             Yp1 = Yo
-            ' Despite its name, Xmin holds the pixel x of the right end of the axis: Xo plus the X
+            ' XpAxisEnd holds the pixel x of the right end of the axis: Xo plus the X
             ' range times ScaleX.
-            Xmin = CInt(Xp1 + Math.Abs(MyG.Xmax - MyG.Xmin) * ScaleX) ' maximum width
+            XpAxisEnd = CInt(Xp1 + Math.Abs(MyG.Xmax - MyG.Xmin) * ScaleX) ' maximum width
             Ymin = Yo
             Yp2 = CInt(Yo + Math.Abs(MyG.Ymax - MyG.Ymin) * ScaleY) 'maximum height
             Xmax = CInt(Xp1 + Math.Abs(MyG.Xmax - MyG.Xmin) * ScaleX)
-            g.DrawLine(PenP1, Xp1, Yp1, Xmin, Ymin)
+            g.DrawLine(PenP1, Xp1, Yp1, XpAxisEnd, Ymin)
             ' Title is centred at about 3 px per character left of the axis midpoint, 40 px above
             ' the axis. Tick labels sit 20 px above it.
-            g.DrawString(MyG.Xtitle, fontF, brush1, (Xp1 + Xmin) / 2 - MyG.Xtitle.Length * 3, Yp1 - 40)
+            g.DrawString(MyG.Xtitle, fontF, brush1, (Xp1 + XpAxisEnd) / 2 - MyG.Xtitle.Length * 3, Yp1 - 40)
             fontF = New Font("Arial", 10, FontStyle.Regular)
             XminValue = MyG.Xmin
             XpixEndHorizScale = CInt(Xo) ' is equal to xmin
