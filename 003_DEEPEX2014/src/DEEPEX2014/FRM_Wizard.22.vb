@@ -91,8 +91,8 @@ Partial Public Class FRM_Wizard
 
         ' This is where slope m3 from (x2, y2) reaches the base ground elevation.
         x5 = x2 + (BaseGroundEL - y2) / m3
-        ' Despite its name, xQb is an elevation (Top minus D) and is used as a Y value below.
-        Dim xQb As Double = (Top - D)
+        ' yQb is an elevation (Top minus D) and is used as a Y value below.
+        Dim yQb As Double = (Top - D)
         Dim xqTt As Double = w + L4
         Dim HapronExtend As Double = 0
         Dim HapronHorz As Double = 0
@@ -104,8 +104,8 @@ Partial Public Class FRM_Wizard
             ' with m4 entered as 1.5 gives 2 / 0.667 = 3.
             MyLoadOffset = HapronExtend / Math.Abs(m4)
         End If
-        ' With m4 negative and BaseGroundEL below xQb, x4 lies right of xqTt.
-        x4 = xqTt + (BaseGroundEL - xQb) / m4
+        ' With m4 negative and BaseGroundEL below yQb, x4 lies right of xqTt.
+        x4 = xqTt + (BaseGroundEL - yQb) / m4
         ' Left and Right only widen, leaving room for the slopes plus a margin of w or 3w, rounded
         ' to whole units.
         ls = Math.Min(ls, x5 - w)
@@ -181,8 +181,8 @@ Partial Public Class FRM_Wizard
             DS.LayerLines(3).Index = MyBaseSoil
             DS.LayerLines(3).PT(0) = New Dpoint With {.X = ls, .Y = BaseGroundEL}
             If MyProblemType = FRM_Wizard.ProblemType_QuayWall_WaveBarrier Then
-                ' From here y2 holds the xQb elevation for the wave barrier.
-                y2 = xQb
+                ' From here y2 holds the yQb elevation for the wave barrier.
+                y2 = yQb
                 ' Mirrors the right side about the wall. The left toe sits as far left of CuLoc as
                 ' x4 sits right of pileLoc, and x2 mirrors xqTt the same way.
                 x5 = CuLoc - (x4 - pileLoc)
@@ -195,8 +195,8 @@ Partial Public Class FRM_Wizard
                 DS.LayerLines(3).PT(2) = New Dpoint With {.X = x2, .Y = y2}
             End If
             DS.LayerLines(3).PT(3) = New Dpoint With {.X = CuLoc, .Y = y2}
-            DS.LayerLines(3).PT(4) = New Dpoint With {.X = pileLoc, .Y = xQb}
-            DS.LayerLines(3).PT(5) = New Dpoint With {.X = xqTt, .Y = xQb}
+            DS.LayerLines(3).PT(4) = New Dpoint With {.X = pileLoc, .Y = yQb}
+            DS.LayerLines(3).PT(5) = New Dpoint With {.X = xqTt, .Y = yQb}
             DS.LayerLines(3).PT(6) = New Dpoint With {.X = x4, .Y = BaseGroundEL}
             DS.LayerLines(3).PT(7) = New Dpoint With {.X = RS, .Y = BaseGroundEL}
         Else
@@ -205,7 +205,7 @@ Partial Public Class FRM_Wizard
                 DS.LayerLines(3).PT = New Dpoint(11) {}
                 DS.LayerLines(3).Index = MyBaseSoil
                 DS.LayerLines(3).PT(0) = New Dpoint With {.X = ls, .Y = BaseGroundEL}
-                y2 = xQb
+                y2 = yQb
                 x5 = CuLoc - (x4 - pileLoc)
                 DS.LayerLines(3).PT(1) = New Dpoint With {.X = x5 - HapronHorz, .Y = BaseGroundEL}
                 DS.LayerLines(3).PT(2) = New Dpoint With {.X = x5 - HapronHorz + MyLoadOffset, .Y = BaseGroundEL + HapronExtend}
@@ -213,8 +213,8 @@ Partial Public Class FRM_Wizard
                 x2 = CuLoc - (xqTt - pileLoc)
                 DS.LayerLines(3).PT(4) = New Dpoint With {.X = x2, .Y = y2}
                 DS.LayerLines(3).PT(5) = New Dpoint With {.X = CuLoc, .Y = y2}
-                DS.LayerLines(3).PT(6) = New Dpoint With {.X = pileLoc, .Y = xQb}
-                DS.LayerLines(3).PT(7) = New Dpoint With {.X = xqTt, .Y = xQb}
+                DS.LayerLines(3).PT(6) = New Dpoint With {.X = pileLoc, .Y = yQb}
+                DS.LayerLines(3).PT(7) = New Dpoint With {.X = xqTt, .Y = yQb}
                 DS.LayerLines(3).PT(8) = New Dpoint With {.X = x4 - MyLoadOffset, .Y = BaseGroundEL + HapronExtend}
                 DS.LayerLines(3).PT(9) = New Dpoint With {.X = x4 + HapronHorz - MyLoadOffset, .Y = BaseGroundEL + HapronExtend}
                 DS.LayerLines(3).PT(10) = New Dpoint With {.X = x4 + HapronHorz, .Y = BaseGroundEL}
@@ -227,8 +227,8 @@ Partial Public Class FRM_Wizard
                 DS.LayerLines(3).PT(1) = New Dpoint With {.X = x5, .Y = BaseGroundEL}
                 DS.LayerLines(3).PT(2) = New Dpoint With {.X = x2, .Y = y2}
                 DS.LayerLines(3).PT(3) = New Dpoint With {.X = CuLoc, .Y = y2}
-                DS.LayerLines(3).PT(4) = New Dpoint With {.X = pileLoc, .Y = xQb}
-                DS.LayerLines(3).PT(5) = New Dpoint With {.X = xqTt, .Y = xQb}
+                DS.LayerLines(3).PT(4) = New Dpoint With {.X = pileLoc, .Y = yQb}
+                DS.LayerLines(3).PT(5) = New Dpoint With {.X = xqTt, .Y = yQb}
                 DS.LayerLines(3).PT(6) = New Dpoint With {.X = x4 - MyLoadOffset, .Y = BaseGroundEL + HapronExtend}
                 DS.LayerLines(3).PT(7) = New Dpoint With {.X = x4 + HapronHorz - MyLoadOffset, .Y = BaseGroundEL + HapronExtend}
                 DS.LayerLines(3).PT(8) = New Dpoint With {.X = x4 + HapronHorz, .Y = BaseGroundEL}
@@ -406,8 +406,8 @@ Partial Public Class FRM_Wizard
                             DS.Staging(0).S(i).SurfaceL(j) = New Dpoint With {.X = DS.LayerLines(0).PT(j).X, .Y = DS.LayerLines(0).PT(j).Y}
                         Next
                         ReDim DS.Staging(0).S(i).SurfaceR(5)
-                        DS.Staging(0).S(i).SurfaceR(0) = New Dpoint With {.X = w, .Y = xQb}
-                        DS.Staging(0).S(i).SurfaceR(1) = New Dpoint With {.X = xqTt, .Y = xQb}
+                        DS.Staging(0).S(i).SurfaceR(0) = New Dpoint With {.X = w, .Y = yQb}
+                        DS.Staging(0).S(i).SurfaceR(1) = New Dpoint With {.X = xqTt, .Y = yQb}
                         DS.Staging(0).S(i).SurfaceR(2) = New Dpoint With {.X = x4 - MyLoadOffset, .Y = BaseGroundEL + HapronExtend}
                         DS.Staging(0).S(i).SurfaceR(3) = New Dpoint With {.X = x4 - MyLoadOffset + HapronHorz, .Y = BaseGroundEL + HapronExtend}
                         DS.Staging(0).S(i).SurfaceR(4) = New Dpoint With {.X = x4 + HapronHorz, .Y = BaseGroundEL}
@@ -422,8 +422,8 @@ Partial Public Class FRM_Wizard
                             DS.Staging(0).S(i).SurfaceL(j) = New Dpoint With {.X = DS.LayerLines(0).PT(j).X, .Y = DS.LayerLines(0).PT(j).Y}
                         Next
                         ReDim DS.Staging(0).S(i).SurfaceR(3)
-                        DS.Staging(0).S(i).SurfaceR(0) = New Dpoint With {.X = w, .Y = xQb}
-                        DS.Staging(0).S(i).SurfaceR(1) = New Dpoint With {.X = xqTt, .Y = xQb}
+                        DS.Staging(0).S(i).SurfaceR(0) = New Dpoint With {.X = w, .Y = yQb}
+                        DS.Staging(0).S(i).SurfaceR(1) = New Dpoint With {.X = xqTt, .Y = yQb}
                         DS.Staging(0).S(i).SurfaceR(2) = New Dpoint With {.X = x4, .Y = BaseGroundEL}
                         DS.Staging(0).S(i).SurfaceR(3) = New Dpoint With {.X = RS, .Y = BaseGroundEL}
                         DS.Staging(0).S(i).EQ_Method = 5
@@ -437,14 +437,14 @@ Partial Public Class FRM_Wizard
                     DS.SetLevelSurface(Top, -1, 0, i, i, p3)
                     If CHK_QUAY_EXTEND_APRON.Checked = False Then
                         ReDim DS.Staging(0).S(i).SurfaceR(3)
-                        DS.Staging(0).S(i).SurfaceR(0) = New Dpoint With {.X = w, .Y = xQb}
-                        DS.Staging(0).S(i).SurfaceR(1) = New Dpoint With {.X = xqTt, .Y = xQb}
+                        DS.Staging(0).S(i).SurfaceR(0) = New Dpoint With {.X = w, .Y = yQb}
+                        DS.Staging(0).S(i).SurfaceR(1) = New Dpoint With {.X = xqTt, .Y = yQb}
                         DS.Staging(0).S(i).SurfaceR(2) = New Dpoint With {.X = x4, .Y = BaseGroundEL}
                         DS.Staging(0).S(i).SurfaceR(3) = New Dpoint With {.X = RS, .Y = BaseGroundEL}
                     Else
                         ReDim DS.Staging(0).S(i).SurfaceR(5)
-                        DS.Staging(0).S(i).SurfaceR(0) = New Dpoint With {.X = w, .Y = xQb}
-                        DS.Staging(0).S(i).SurfaceR(1) = New Dpoint With {.X = xqTt, .Y = xQb}
+                        DS.Staging(0).S(i).SurfaceR(0) = New Dpoint With {.X = w, .Y = yQb}
+                        DS.Staging(0).S(i).SurfaceR(1) = New Dpoint With {.X = xqTt, .Y = yQb}
                         DS.Staging(0).S(i).SurfaceR(2) = New Dpoint With {.X = x4 - MyLoadOffset, .Y = BaseGroundEL + HapronExtend}
                         DS.Staging(0).S(i).SurfaceR(3) = New Dpoint With {.X = x4 - MyLoadOffset + HapronHorz, .Y = BaseGroundEL + HapronExtend}
                         DS.Staging(0).S(i).SurfaceR(4) = New Dpoint With {.X = x4 + HapronHorz, .Y = BaseGroundEL}
