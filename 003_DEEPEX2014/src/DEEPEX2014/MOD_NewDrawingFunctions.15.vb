@@ -348,7 +348,7 @@ Partial Module MOD_NewDrawingFunctions
                 ' work silently, and slices already handled keep their new paths.
                 Ntot = MyS.Slices.GetUpperBound(0)
 
-                Dim Xs1, ys1, XS2, yS2, Xt1, Xt2 As Integer
+                Dim Xs1, ys1, XS2, yS2, yt1, yt2 As Integer
 
                 For i = 0 To Ntot
                     MyS.Slices(i).DetectPath = New DetectionPath(DS_Index, 24, 0, MyN1)
@@ -357,10 +357,10 @@ Partial Module MOD_NewDrawingFunctions
                     XS2 = Xo + (MyS.Slices(i).Xs2 - MyG.Xmin) * MyG.ScaleX
                     ys1 = Yo + (MyG.Ymax - MyS.Slices(i).Zs1) * MyG.ScaleY
                     yS2 = Yo + (MyG.Ymax - MyS.Slices(i).Zs2) * MyG.ScaleY
-                    ' Despite their names, Xt1 and Xt2 hold the screen Y of the slice top at each
+                    ' yt1 and yt2 hold the screen Y of the slice top at each
                     ' side.
-                    Xt2 = Yo + (MyG.Ymax - MyS.Slices(i).ZT2) * MyG.ScaleY
-                    Xt1 = Yo + (MyG.Ymax - MyS.Slices(i).ZT1) * MyG.ScaleY
+                    yt2 = Yo + (MyG.Ymax - MyS.Slices(i).ZT2) * MyG.ScaleY
+                    yt1 = Yo + (MyG.Ymax - MyS.Slices(i).ZT1) * MyG.ScaleY
 
                     'scendo dalla sinistra
                     MyS.Slices(i).DetectPath.GRP = New System.Drawing.Drawing2D.GraphicsPath
@@ -370,8 +370,8 @@ Partial Module MOD_NewDrawingFunctions
                     ' The outline runs along the base from left to right, up the right side and
                     ' across the top. CloseFigure adds the left side.
                     MyS.Slices(i).DetectPath.GRP.AddLine(Xs1, ys1, XS2, yS2)
-                    MyS.Slices(i).DetectPath.GRP.AddLine(XS2, yS2, XS2, Xt2)
-                    MyS.Slices(i).DetectPath.GRP.AddLine(XS2, Xt2, Xs1, Xt1)
+                    MyS.Slices(i).DetectPath.GRP.AddLine(XS2, yS2, XS2, yt2)
+                    MyS.Slices(i).DetectPath.GRP.AddLine(XS2, yt2, Xs1, yt1)
                     MyS.Slices(i).DetectPath.GRP.CloseFigure()
                     MyS.Slices(i).DetectPath.Index = i
 
