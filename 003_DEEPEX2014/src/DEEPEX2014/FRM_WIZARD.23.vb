@@ -201,22 +201,22 @@ skip1:
 
         'add std reinforcement groups
         Dim vSpacing As Double
-        Dim xRfin As Double
+        Dim yRfin As Double
         Dim yRstart As Double
         Dim rType As Integer
 
         vSpacing = TXT_MSE_R_SPACE.Text
-        ' Despite the names, both values are elevations. xRfin is half a spacing above the bottom
+        ' Both values are elevations. yRfin is half a spacing above the bottom
         ' and yRstart is a quarter spacing below the top. Example: bottom 9.4, top 10.9, spacing
         ' 0.75 gives 9.775 and 10.7125.
-        xRfin = y1Soil + vSpacing / 2.0
+        yRfin = y1Soil + vSpacing / 2.0
         yRstart = DS.Staging(0).MyWall.Top - vSpacing / 4.0
         Lfix = TXT_Lfix.Text
         rType = CBX_MSE_R_TYPE.SelectedIndex
         ' rType 8 (first list entry) gets the masonry-block capacity further down. With nothing
         ' selected, rType becomes 7.
         rType += 8
-        DeepCommandCenter.AddNewMSEreinforcementGroup(DS.Supports, xRfin, yRstart, vSpacing, x1body, Lfix, 0.0, 0, -1, 1, DS, P3, rType)
+        DeepCommandCenter.AddNewMSEreinforcementGroup(DS.Supports, yRfin, yRstart, vSpacing, x1body, Lfix, 0.0, 0, -1, 1, DS, P3, rType)
 
 
         y1Wall = DS.Staging(0).MyWall.Top
@@ -269,8 +269,8 @@ skip1:
                     PD.PassSameWallSectionIndex(WI, P3.WallSections)
                     DS.WallElements.Add(PD)
                     yRstart = PD.Top - vSpacing / 4.0
-                    xRfin = PD.Bottom + vSpacing / 2.0
-                    DeepCommandCenter.AddNewMSEreinforcementGroup(DS.Supports, xRfin, yRstart, vSpacing, x1body, Lfix, 0.0, 0, -1, STG, DS, P3, rType)
+                    yRfin = PD.Bottom + vSpacing / 2.0
+                    DeepCommandCenter.AddNewMSEreinforcementGroup(DS.Supports, yRfin, yRstart, vSpacing, x1body, Lfix, 0.0, 0, -1, STG, DS, P3, rType)
                 End If
             Next
         Next
