@@ -136,12 +136,12 @@ Friend Class ForecastProperty
         Return MeasuredDepth
     End Function
     Public Shared Sub printmatlab(ByRef MeasuredData As List(Of Double()), ByRef NumericalData As List(Of Double()), ByRef L As Double())
-        Dim thdty = "Length:" + vbCrLf + "L=["
+        Dim lengthText = "Length:" + vbCrLf + "L=["
         For u As Integer = 0 To L.Length - 1
-            thdty = thdty + " " & L(u) & " "
+            lengthText = lengthText + " " & L(u) & " "
         Next
 
-        thdty = thdty + "]" + vbCrLf
+        lengthText = lengthText + "]" + vbCrLf
 
         Dim forecast = "Meassured:" + vbCrLf
 
@@ -170,7 +170,7 @@ Friend Class ForecastProperty
             numeric = numeric + "]" + vbCrLf
         Next
 
-        Dim thdty21 = "MatlabData for  :" + vbCrLf + thdty + numeric + forecast
+        Dim thdty21 = "MatlabData for  :" + vbCrLf + lengthText + numeric + forecast
 
     End Sub
     Public Shared Function InterpolateMeassuredData(ByRef InclinometerRes As MOD_InclinometerMomentConnector.InclinometerMomentResult, ByRef L As Double(), ByRef stg As Integer, ByRef Use_Fitted_Values As Boolean) As Double()
