@@ -143,21 +143,21 @@ Friend Class ForecastProperty
 
         lengthText = lengthText + "]" + vbCrLf
 
-        Dim forecast = "Meassured:" + vbCrLf
+        Dim measuredText = "Meassured:" + vbCrLf
 
         For u As Integer = 0 To MeasuredData.Count - 1
             If MeasuredData(u) Is Nothing Or MeasuredData(u).Length = 0 Then
-                forecast = forecast + "M" & u & "=["
+                measuredText = measuredText + "M" & u & "=["
                 For i As Integer = 0 To L.Length - 1
-                    forecast = forecast + " " & 0 & " "
+                    measuredText = measuredText + " " & 0 & " "
                 Next
-                forecast = forecast + "]" + vbCrLf
+                measuredText = measuredText + "]" + vbCrLf
             Else
-                forecast = forecast + "M" & u & "=["
+                measuredText = measuredText + "M" & u & "=["
                 For uu As Integer = 0 To MeasuredData(u).Length - 1
-                    forecast = forecast + " " & MeasuredData(u)(uu) & " "
+                    measuredText = measuredText + " " & MeasuredData(u)(uu) & " "
                 Next
-                forecast = forecast + "]" + vbCrLf
+                measuredText = measuredText + "]" + vbCrLf
             End If
         Next
 
@@ -170,7 +170,7 @@ Friend Class ForecastProperty
             numeric = numeric + "]" + vbCrLf
         Next
 
-        Dim thdty21 = "MatlabData for  :" + vbCrLf + lengthText + numeric + forecast
+        Dim thdty21 = "MatlabData for  :" + vbCrLf + lengthText + numeric + measuredText
 
     End Sub
     Public Shared Function InterpolateMeassuredData(ByRef InclinometerRes As MOD_InclinometerMomentConnector.InclinometerMomentResult, ByRef L As Double(), ByRef stg As Integer, ByRef Use_Fitted_Values As Boolean) As Double()
