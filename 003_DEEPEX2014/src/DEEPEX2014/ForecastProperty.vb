@@ -170,7 +170,7 @@ Friend Class ForecastProperty
             numeric = numeric + "]" + vbCrLf
         Next
 
-        Dim thdty21 = "MatlabData for  :" + vbCrLf + lengthText + numeric + measuredText
+        Dim matlabText = "MatlabData for  :" + vbCrLf + lengthText + numeric + measuredText
 
     End Sub
     Public Shared Function InterpolateMeassuredData(ByRef InclinometerRes As MOD_InclinometerMomentConnector.InclinometerMomentResult, ByRef L As Double(), ByRef stg As Integer, ByRef Use_Fitted_Values As Boolean) As Double()
