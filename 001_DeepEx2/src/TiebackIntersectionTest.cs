@@ -87,7 +87,6 @@ namespace DeepEx2
         /// </summary>
         public static Boolean PointLacksClearanceFromCone(Vertex origin, Vertex end, Double radius, Vertex pnt, Double clearance)
         {
-            Vertex planeLine = (pnt - origin);
             Vertex planeLineNorm = (end - origin);
 
 

@@ -85,7 +85,6 @@ namespace DeepEx2.Monitoring
         public List<sMonitoringPoint> GetMeasurmentsBetweenTime(DateTime startTime, DateTime endTime)
         {
             List<ConstructionTimeEvent> evntList = this.GetTimeline().GetEventsBetweenTime(startTime, endTime, false);
-            List<string> addedTags = new List<string>();
             List<sMonitoringPoint> mpoints = new List<sMonitoringPoint>();
 
             foreach (ConstructionTimeEvent c in evntList)

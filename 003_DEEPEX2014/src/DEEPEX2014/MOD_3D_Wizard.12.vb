@@ -231,7 +231,6 @@ Partial Module MOD_3D_Wizard
                     pGeosection.show_fencediagram = True
                     pGeosection.GenerateFenceDiagramItems(P3)
                 Catch ex As Exception
-                    Dim dfhdgh As Integer = 1
                 End Try
                 ' An existing section is already in the list; only a new one is added.
                 If ItsnewGeoSection Then P3.GeoSections.Add(pGeosection)
