@@ -14,7 +14,7 @@ Public Class AutoSoiltest
         Dim path As String = url
         ' Line one of the file names the material law and its parameters; line two describes
         ' the test.
-        Dim trr As New StreamReader(path & "\soiltest.txt")
+        Using trr As New StreamReader(path & "\soiltest.txt")
         Dim text As String
         Dim lines() As String
         text = trr.ReadLine
@@ -128,10 +128,10 @@ Public Class AutoSoiltest
             End Using
         ElseIf lines(0) = "userTriaxial" Then
             Do While trr.EndOfStream = False
-
+                text = trr.ReadLine
             Loop
         End If
-        ' The reader is closed only here, after the output file is written.
-        trr.Dispose()
+        ' The reader is closed here, after the output file is written, or when an error leaves the block.
+        End Using
     End Sub
 End Class
