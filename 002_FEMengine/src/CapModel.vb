@@ -102,6 +102,7 @@ Public Class CapModel
             etotTemp(1) = etot(1) + de(1)
             etotTemp(2) = etot(2)
             etotTemp(5) = etot(5) + de(2) / 2
+            etotalplasticTemp = etotalplastic
             IsYielded = False
 
         Else
@@ -145,7 +146,7 @@ Public Class CapModel
 
                 etotTemp(5) = etot(5) + de(2) / 2
 
-                etotalplasticTemp = etotalplasticTemp + dg
+                etotalplasticTemp = etotalplastic + dg
             Else
                 'Apex Region
                 ApexReturn = True
@@ -155,6 +156,7 @@ Public Class CapModel
                 P = P - K * dgApex
                 Sn(0) = P
                 Sn(1) = P
+                Sn(2) = 0
                 Sn(3) = P
 
                 sDevtotTemp(0) = 0
@@ -171,7 +173,7 @@ Public Class CapModel
                 etotTemp(1) = etot(1) + de(1)
 
                 etotTemp(5) = etot(5) + de(2) / 2
-                etotalplasticTemp = etotalplasticTemp + dg
+                etotalplasticTemp = etotalplastic + dgApex
 
             End If
 
