@@ -315,6 +315,7 @@ Public Class DM04Opt
     Public Overrides Sub imposeStressState3D(ByRef Simp As Double())
         For i As Integer = 0 To 5
             stot(i) = Simp(i)
+            stotTemp(i) = stot(i)
         Next
         ' alpha is the deviatoric stress divided by the mean stress. For example,
         ' (-130,-100,-70) gives p = -100 and alpha = (0.3, 0, -0.3). A zero mean gives

@@ -281,6 +281,7 @@ Public Class elasticOpt
 
         ' The caller's array is kept by reference and its length becomes stot's length.
         stot = Simp
+        stotTemp = Simp.Clone
 
     End Sub
 
