@@ -48,6 +48,18 @@ Public Class Diagnostic
         cadEngine.femSolver.rundiagnostic()
     End Sub
 
+    Private Sub Diagnostic_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
+        FPStimer.Stop()
+    End Sub
+
+    Private Sub Diagnostic_VisibleChanged(sender As Object, e As EventArgs) Handles MyBase.VisibleChanged
+        If Visible Then FPStimer.Start()
+    End Sub
+
+    Private Sub Diagnostic_Disposed(sender As Object, e As EventArgs) Handles MyBase.Disposed
+        FPStimer.Dispose()
+    End Sub
+
     Private Sub Diagnostic_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
     End Sub
