@@ -709,11 +709,11 @@ Public Class DruckerPragerHardening
             Dim evd = matrix.Evd(MathNet.Numerics.LinearAlgebra.Symmetricity.Symmetric)
             Dim evec = evd.EigenVectors
             eigproj(0, 0) = (evec(0, 0)) ^ 2
-            eigproj(1, 0) = (evec(0, 0) * evec(1, 0))
-            eigproj(2, 0) = (evec(0, 1)) ^ 2
+            eigproj(1, 0) = (evec(1, 0)) ^ 2
+            eigproj(2, 0) = (evec(0, 0) * evec(1, 0))
             eigproj(0, 1) = (evec(0, 1)) ^ 2
-            eigproj(1, 1) = (evec(0, 1) * evec(1, 1))
-            eigproj(2, 1) = (evec(1, 1)) ^ 2
+            eigproj(1, 1) = (evec(1, 1)) ^ 2
+            eigproj(2, 1) = (evec(0, 1) * evec(1, 1))
 
         Else
             repeat = False

@@ -1679,12 +1679,12 @@ Public Class SmoothSoilHardening
             Dim Ev As MathNet.Numerics.LinearAlgebra.Matrix(Of Double)
             Ev = rsxx.Evd(MathNet.Numerics.LinearAlgebra.Symmetricity.Symmetric).EigenVectors
             eigproj(0, 0) = (Ev(0, 0) ^ 2)
-            eigproj(1, 0) = Ev(0, 0) * Ev(1, 0)
-            eigproj(2, 0) = (Ev(0, 1) ^ 2)
+            eigproj(1, 0) = (Ev(1, 0) ^ 2)
+            eigproj(2, 0) = Ev(0, 0) * Ev(1, 0)
 
             eigproj(0, 1) = (Ev(0, 1) ^ 2)
-            eigproj(1, 1) = Ev(0, 1) * Ev(1, 1)
-            eigproj(2, 1) = (Ev(1, 1) ^ 2)
+            eigproj(1, 1) = (Ev(1, 1) ^ 2)
+            eigproj(2, 1) = Ev(0, 1) * Ev(1, 1)
 
             Exit Sub
         End If

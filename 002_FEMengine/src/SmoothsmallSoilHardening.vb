@@ -1752,11 +1752,11 @@ Public Class SmoothsmallSoilHardening
             tensor(1, 1) = sy
             Dim EVD As MathNet.Numerics.LinearAlgebra.Matrix(Of Double) = tensor.Evd(MathNet.Numerics.LinearAlgebra.Symmetricity.Symmetric).EigenVectors
             eigproj(0, 0) = EVD(0, 0) ^ 2
-            eigproj(1, 0) = EVD(0, 0) * EVD(1, 0)
-            eigproj(2, 0) = EVD(0, 1) ^ 2
+            eigproj(1, 0) = EVD(1, 0) ^ 2
+            eigproj(2, 0) = EVD(0, 0) * EVD(1, 0)
             eigproj(0, 1) = EVD(0, 1) ^ 2
-            eigproj(1, 1) = EVD(0, 1) * EVD(1, 1)
-            eigproj(2, 1) = EVD(1, 1) ^ 2
+            eigproj(1, 1) = EVD(1, 1) ^ 2
+            eigproj(2, 1) = EVD(0, 1) * EVD(1, 1)
         Else
             repeat = False
             For ij = 0 To 1
