@@ -199,10 +199,10 @@ Public Class elasticOpt
 
     Overrides Sub update()
         Dim i As Integer
-        For i = 0 To 3
+        For i = 0 To 5
             etot(i) = etotTemp(i)
         Next
-        For i = 0 To 3
+        For i = 0 To 5
             stot(i) = stotTemp(i)
         Next
         SexcessPore = SexcessPoreTemp
