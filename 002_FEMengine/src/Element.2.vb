@@ -261,8 +261,8 @@ Public Class multilinearSpring2D
                     Return f
                 End If
             Else
-                If u <= uvalues(j) And u >= uvalues(j + 1) Then
-                    f = -(-u - uvalues(j)) / (uvalues(j + 1) - uvalues(j)) * (Fvalues(j + 1) - Fvalues(j)) + Fvalues(j)
+                If -u >= uvalues(j) And -u <= uvalues(j + 1) Then
+                    f = -((-u - uvalues(j)) / (uvalues(j + 1) - uvalues(j)) * (Fvalues(j + 1) - Fvalues(j)) + Fvalues(j))
                     Return f
                 End If
             End If
@@ -273,7 +273,7 @@ Public Class multilinearSpring2D
             f = (u - uvalues(nv - 1)) / (uvalues(nv) - uvalues(nv - 1)) * (Fvalues(nv) - Fvalues(nv - 1)) + Fvalues(nv - 1)
             Return f
         Else
-            f = -(-u - uvalues(nv - 1)) / (uvalues(nv) - uvalues(nv - 1)) * (Fvalues(nv) - Fvalues(nv - 1)) + Fvalues(nv - 1)
+            f = -((-u - uvalues(nv - 1)) / (uvalues(nv) - uvalues(nv - 1)) * (Fvalues(nv) - Fvalues(nv - 1)) + Fvalues(nv - 1))
             Return f
         End If
 
@@ -289,7 +289,7 @@ Public Class multilinearSpring2D
                     Return k
                 End If
             Else
-                If u <= uvalues(j) And u >= uvalues(j + 1) Then
+                If -u >= uvalues(j) And -u <= uvalues(j + 1) Then
                     k = (Fvalues(j + 1) - Fvalues(j)) / (uvalues(j + 1) - uvalues(j))
                     Return k
                 End If
