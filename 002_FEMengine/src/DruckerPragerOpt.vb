@@ -74,10 +74,10 @@ Public Class DruckerPragerOpt
         ct = 0 * co
         etat = Math.Atan(1 + (1 / 2) * Math.Tan(eta))
 
+        TensionCUTOFF = tensioncutoff
         If ct >= co Or co = 0 Then
             TensionCUTOFF = False
         End If
-        TensionCUTOFF = tensioncutoff
         ' In tension-only mode the main cone itself uses etat for both friction and dilation, with
         ' cohesion ct. The separate cutoff check is switched off so that this surface is not
         ' tested twice.

@@ -68,10 +68,10 @@ Public Class ExponentialCohOpt
         Me.ct = 0 * co
         ' Example eta=0.4804 gives etat ≈ 0.900, so etat - eta in the corner return is not zero.
         Me.etat = Math.Atan(1.0 + 0.5 * Math.Tan(eta))
+        Me.TensionCUTOFF = tensioncutoff
         If ct >= co Or co = 0 Then
             Me.TensionCUTOFF = False
         End If
-        Me.TensionCUTOFF = tensioncutoff
         ' The cut-off cone replaces the friction cone. The separate cut-off is switched off so the
         ' same surface is not checked twice.
         If Applyonlytension Then
@@ -126,6 +126,10 @@ Public Class ExponentialCohOpt
         temp(1) = stot(1) + 2 * G * dev(1)
         temp(2) = stot(2) + 2 * G * dev(2)
         temp(3) = stot(3) + 2 * G * dev(3)
+        sstr(0) = temp(0) + dp_v
+        sstr(1) = temp(1) + dp_v
+        sstr(2) = temp(2)
+        sstr(3) = temp(3) + dp_v
         ' For a deviatoric vector this is sqrt(J2), with shear counted twice. Example [2,-2,0,0]
         ' gives sqrt(0.5*8) = 2.
         Dim q_tr As Double = Math.Sqrt(temp(2) ^ 2 + 1 / 2 * (temp(0) ^ 2 + temp(1) ^ 2 + temp(3) ^ 2))
@@ -522,11 +526,11 @@ Public Class ExponentialCohOpt
     ''' </summary>
     Public Overrides Sub imposeStressStatePlainStrain(ByRef Sxx As Double, ByRef Syy As Double, ByRef Szz As Double, ByRef Sxy As Double)
         Dim sto(3) As Double
-        sto(0) = Sxx
-        sto(1) = Syy
-        sto(2) = Sxy
-        sto(3) = Szz
         Dim dp As Double = (Sxx + Syy + Szz) / 3
+        sto(0) = Sxx - dp
+        sto(1) = Syy - dp
+        sto(2) = Sxy
+        sto(3) = Szz - dp
         Dim q_tr As Double = Math.Sqrt(sto(2) ^ 2 + 1 / 2 * (sto(0) ^ 2 + sto(1) ^ 2 + sto(3) ^ 2))
         Dim FFT, ybar As Double
         FFT = q_tr + eta * dp - ksi * co
