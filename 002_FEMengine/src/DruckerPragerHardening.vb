@@ -533,9 +533,9 @@ Public Class DruckerPragerHardening
         End If
     End Function
     Public Function CopyMat()
-        ' The copy takes the current, possibly reduced, strength with fsCurrent = 1 and no stress
+        ' The copy takes the current, possibly reduced, strength with its fsCurrent and no stress
         ' or strain state.
-        CopyMat = New DruckerPragerHardening(MATid, E50ref, Eurref, m, sigmaref, vur, co, phi, psi, Rf, Kw)
+        CopyMat = New DruckerPragerHardening(MATid, E50ref, Eurref, m, sigmaref, vur, co, phi, psi, Rf, Kw) With {.fsCurrent = fsCurrent}
     End Function
 
     Public Overrides Function getStress()

@@ -968,10 +968,10 @@ Public Class DruckerPragerOpt
     End Function
     ''' <summary>
     ''' The copy gets the current, possibly reduced, strength and cutoff flag. Strain and stress
-    ''' state are not carried over, and fsApplied starts again at 1.
+    ''' state are not carried over; fsApplied is carried over with the strength.
     ''' </summary>
     Public Function CopyMat()
-        Return New DruckerPragerOpt(MATid, E, v, co, ph, ps, Kw, TensionCUTOFF)
+        Return New DruckerPragerOpt(MATid, E, v, co, ph, ps, Kw, TensionCUTOFF) With {.fsApplied = fsApplied}
     End Function
     Public Overrides Function getStress()
         ' The storage order {xx, yy, xy, zz} is the plane-strain order the other laws return.

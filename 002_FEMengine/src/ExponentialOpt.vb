@@ -1115,7 +1115,9 @@ Public Class ExponentialOpt
     Public Function CopyMat() As Object
             ' The copy takes the current, possibly reduced, strength. It gets no stress or strain
             ' history, so it starts at E for zero stress.
-            Return New ExponentialOpt(MATid, Eref, m, sref, Eurref, v, co, phi, psi, Kw)
+            Dim copy As New ExponentialOpt(MATid, Eref, m, sref, Eurref, v, co, phi, psi, Kw)
+            copy.fs = fs
+            Return copy
     End Function
 
 
@@ -1166,11 +1168,11 @@ Public Class ExponentialOpt
                 Dim mprojz = evdt.EigenVectors
 
                 eigproj(0, 0) = mprojz(0, 0) ^ 2
-                eigproj(1, 0) = mprojz(0, 0) * mprojz(1, 0)
-                eigproj(2, 0) = mprojz(0, 1) ^ 2
+                eigproj(1, 0) = mprojz(1, 0) ^ 2
+                eigproj(2, 0) = mprojz(0, 0) * mprojz(1, 0)
                 eigproj(0, 1) = mprojz(0, 1) ^ 2
-                eigproj(1, 1) = mprojz(0, 1) * mprojz(1, 1)
-                eigproj(2, 1) = mprojz(1, 1) ^ 2
+                eigproj(1, 1) = mprojz(1, 1) ^ 2
+                eigproj(2, 1) = mprojz(0, 1) * mprojz(1, 1)
 
             Else
                 ' evaluation of spectral components for distinct eigenvalues

@@ -34,7 +34,7 @@ Public Class MohrCoulombOpt
     End Sub
 
     Public Overridable Function CopyMat()
-        Return New MohrCoulombOpt(MATid, E, v, co, phi, psi, Kw)
+        Return New MohrCoulombOpt(MATid, E, v, co, phi, psi, Kw) With {.fsApplied = fsApplied}
     End Function
 
     Public Function getetot()

@@ -1304,7 +1304,7 @@ Public Class SmoothSoilHardening
     Public Function CopyMat()
         ' The copy gets the current co and phi, which may already be reduced, but none of the
         ' stress or hardening state.
-        Return New SmoothSoilHardening(MATid, E50ref, Eoedref, Eurref, m, sigmaref, vur, co, phi, psi, Rf, Kw, failtype, UseAsMc)
+        Return New SmoothSoilHardening(MATid, E50ref, Eoedref, Eurref, m, sigmaref, vur, co, phi, psi, Rf, Kw, failtype, UseAsMc) With {.fs = fs}
     End Function
 #Region "PROPERTIES"
 

@@ -1441,7 +1441,7 @@ Public Class SmoothsmallSoilHardening
         Return calcThetaLode(stot)
     End Function
     Function CopyMat()
-        Return New SmoothsmallSoilHardening(MATid, E50ref, Eoedref, Eurref, G0ref, Gamma07, m, sigmaref, vur, co, phi, psi, Rf, Kw, activeFailType, useAsMohrCoulomb)
+        Return New SmoothsmallSoilHardening(MATid, E50ref, Eoedref, Eurref, G0ref, Gamma07, m, sigmaref, vur, co, phi, psi, Rf, Kw, activeFailType, useAsMohrCoulomb) With {.fsCurrent = fsCurrent}
     End Function
     ''' <summary>
     ''' Plane-strain order (xx, yy, xy, zz).

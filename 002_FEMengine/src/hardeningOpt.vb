@@ -1668,10 +1668,10 @@ finish:
 
     ''' <summary>
     ''' The copy is built from the current co and phi, which are already reduced after
-    ''' changeMaterialsStrength, and fsCurrent restarts at 1. Stress, strain and gp are not copied.
+    ''' changeMaterialsStrength, and fsCurrent with them. Stress, strain and gp are not copied.
     ''' </summary>
     Public Function CopyMat()
-        Dim a As Object = New hardeningOpt(MATid, E50ref, Eurref, m, sigmaref, v, co, phi, psi, Rf, Kw)
+        Dim a As Object = New hardeningOpt(MATid, E50ref, Eurref, m, sigmaref, v, co, phi, psi, Rf, Kw) With {.fsCurrent = fsCurrent}
         Return a
     End Function
     ''' <summary>

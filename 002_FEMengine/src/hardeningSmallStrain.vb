@@ -1575,11 +1575,11 @@ Public Class hardeningSmallStrain
     End Function
     ''' <summary>
     ''' Creates a new instance from the current parameters, so stresses, strains, gp and strain
-    ''' history start fresh, and currentFS is 1 even if co and phi were reduced.
+    ''' history start fresh; currentFS is carried over with the reduced co and phi.
     ''' </summary>
     Public Function CopyMat()
         Dim bb As hardeningSmallStrain
-        bb = New hardeningSmallStrain(Me.MATid, Me.E50ref, Me.Eurref, Me.G0ref, Me.Gamma07, Me.m, Me.sigmaref, Me.v, Me.co, Me.phi, Me.psi, Me.Kw)
+        bb = New hardeningSmallStrain(Me.MATid, Me.E50ref, Me.Eurref, Me.G0ref, Me.Gamma07, Me.m, Me.sigmaref, Me.v, Me.co, Me.phi, Me.psi, Me.Kw) With {.currentFS = currentFS}
         Return bb
     End Function
 
