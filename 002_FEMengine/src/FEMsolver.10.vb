@@ -4,6 +4,7 @@ Partial Public Class FemSolver
         Dim line As String
 
         Dim r As New IO.StreamReader(urlElements)
+        Try
         While Not r.EndOfStream
 
             line = r.ReadLine()
@@ -257,7 +258,9 @@ Partial Public Class FemSolver
                 End If
 
         End While
-        r.Dispose()
+        Finally
+            r.Dispose()
+        End Try
 
     End Sub
 
