@@ -5,9 +5,10 @@ Partial Public Class FemSolver
     Public Sub inputTimeHistories(ByVal urlTH As String, ByVal localFolder As String)
         ' If the list file is missing, nothing is added and no warning is given.
         If My.Computer.FileSystem.FileExists(urlTH) Then
-            Dim reader As New StreamReader(urlTH)
+            Using reader As New StreamReader(urlTH)
             While Not reader.EndOfStream
                 Dim StageParType As String() = reader.ReadLine.Split({" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
+                If StageParType.Length = 0 Then Continue While
                 If StageParType(0) = "timehistory" Then
                     Dim words As String()
                     Dim x_list As New List(Of Double)
@@ -17,7 +18,7 @@ Partial Public Class FemSolver
                     Dim timehistoryfileinput As Integer
                     ' The folder and file name are joined as they are, so localFolder must end
                     ' with a separator.
-                    Dim localReader As New StreamReader(localFolder + StageParType(1))
+                    Using localReader As New StreamReader(localFolder + StageParType(1))
                     words = localReader.ReadLine.Split({" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
                     varName = words(0)
                     MtagInt = CInt(words(1))
@@ -27,6 +28,7 @@ Partial Public Class FemSolver
                     If timehistoryfileinput = 1 Then
                         While Not localReader.EndOfStream
                             words = localReader.ReadLine.Split({" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
+                            If words.Length = 0 Then Continue While
                             x_list.Add(CDbl(words(0)))
                             y_list.Add(CDbl(words(1)))
                         End While
@@ -39,11 +41,12 @@ Partial Public Class FemSolver
                         ' example, "a 0.5 b 2 c 10" gives 0.5, 2 and 10.
                         TimeHistories.Add(New TimeHistory(varName, CStr(MtagInt), CDbl(words(1)), CDbl(words(3)), CDbl(words(5))))
                     End If
+                    End Using
                 Else
                     ConsoleWarning("Unknown Stage Tag.Element entry Ignored..")
                 End If
             End While
-            reader.Dispose()
+            End Using
         End If
     End Sub
 #End Region
