@@ -16,7 +16,7 @@ Partial Public Class FemSolver
         Dim urlAll As String = urlStages
 
         ' Open the file to read from.
-        Dim sr As StreamReader = New StreamReader(urlAll)
+        Using sr As StreamReader = New StreamReader(urlAll)
 
         Dim line() As String
         Dim lline As String
@@ -25,9 +25,9 @@ Partial Public Class FemSolver
 
             lline = sr.ReadLine
             ' Splitting on spaces and tabs with empty entries removed lets fields be separated by
-            ' any run of whitespace. A blank line gives an empty array, so line(0) below throws
-            ' for it.
+            ' any run of whitespace. A blank line gives an empty array and is skipped.
             line = lline.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
+            If line.Length = 0 Then Continue While
 
             'Begin stage definitions
 
@@ -310,7 +310,7 @@ Partial Public Class FemSolver
                 FemStages(FemStages.Count - 1).contractions.Add(New Contraction(CInt(line(1)), CDbl(line(2))))
 
             ElseIf line(0) = "restrain" Then
-                Dim tempState() As Boolean
+                Dim tempState() As Boolean = Nothing
                 If UBound(line) = 3 Then
                     ' Each string token is converted implicitly to Boolean.
                     tempState = {line(2), line(3)}
@@ -321,7 +321,7 @@ Partial Public Class FemSolver
                     tempState = {line(2), line(3), line(4), line(5), line(6), line(7)}
                 End If
 
-                FemStages(FemStages.Count - 1).restrainNodes.Add(New StageRestrain(line(1), tempState))
+                If tempState IsNot Nothing Then FemStages(FemStages.Count - 1).restrainNodes.Add(New StageRestrain(line(1), tempState))
 
             ElseIf line(0) = "//*//" Then
             Else
@@ -331,7 +331,7 @@ Partial Public Class FemSolver
 
         End While
 
-        sr.Dispose()
+        End Using
 
     End Sub
 
