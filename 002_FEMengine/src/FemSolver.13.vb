@@ -29,15 +29,15 @@ Partial Public Class FemSolver
         url = urlUni
         ' A missing file leaves the material list unchanged and reports nothing.
         If My.Computer.FileSystem.FileExists(urlUni) Then
-            Dim reader As New IO.StreamReader(url) ' has |name of the file as argument
+            Using reader As New IO.StreamReader(url) ' has |name of the file as argument
             Dim FromFileLine() As String
             While Not reader.EndOfStream
 
                 FromFileLine = reader.ReadLine().Split(New String() {" ", vbTab}, System.StringSplitOptions.RemoveEmptyEntries)
-                ' Every line needs at least one token, because a blank line splits to an empty
-                ' array and reading element 0 throws. Any tag other than this one is skipped
+                ' A blank line splits to an empty array and is skipped. Any tag other than
+                ' this one is skipped
                 ' without a warning.
-                If FromFileLine(0) = "uniaxialMultilinearElastic" Then
+                If FromFileLine.Length > 0 AndAlso FromFileLine(0) = "uniaxialMultilinearElastic" Then
                     '   F, D, id
                     Dim n As Integer = CInt((FromFileLine.GetUpperBound(0) - 3) / 2)
 
@@ -54,7 +54,7 @@ Partial Public Class FemSolver
             End While
 
             'flush the streamReader
-            reader.Dispose()
+            End Using
         End If
     End Sub
 
@@ -88,14 +88,16 @@ Partial Public Class FemSolver
         Dim url As String
         url = urlOrderReduce
         If My.Computer.FileSystem.FileExists(urlOrderReduce) Then
-            Dim reader As New IO.StreamReader(url) ' has |name of the file as argument
+            Using reader As New IO.StreamReader(url) ' has |name of the file as argument
             Dim FromFileLine() As String
             While Not reader.EndOfStream
 
                 FromFileLine = reader.ReadLine().Split(New String() {" ", vbTab}, System.StringSplitOptions.RemoveEmptyEntries)
                 ' Only this header sets enabled. Node and element lines are still collected
                 ' without it, and repeated ids or repeated calls append to the lists again.
-                If FromFileLine(0) = "modelorderreduction" Then
+                If FromFileLine.Length = 0 Then
+                    'blank line
+                ElseIf FromFileLine(0) = "modelorderreduction" Then
                     MOR_Analysis.enabled = True
                     MOR_Analysis.reductionMethod = CInt(FromFileLine(1))
                 ElseIf FromFileLine(0) = "reducedNode" Then
@@ -109,7 +111,7 @@ Partial Public Class FemSolver
             End While
 
             'flush the streamReader
-            reader.Dispose()
+            End Using
         End If
     End Sub
 
@@ -119,12 +121,14 @@ Partial Public Class FemSolver
         url = urlWaterStages
         ' Unlike the other readers, this one does not check that the file exists, so a missing
         ' file throws when it is opened.
-        Dim reader As New IO.StreamReader(url) ' has |name of the file as argument
+        Using reader As New IO.StreamReader(url) ' has |name of the file as argument
         Dim FromFileLine() As String
         While Not reader.EndOfStream
 
             FromFileLine = reader.ReadLine().Split(New String() {" ", vbTab}, System.StringSplitOptions.RemoveEmptyEntries)
-            If FromFileLine(0) = "SteadyStateFlow" Then
+            If FromFileLine.Length = 0 Then
+                'blank line
+            ElseIf FromFileLine(0) = "SteadyStateFlow" Then
                 FemStages(j).FlowAnalysisType = 1
             ElseIf FromFileLine(0) = "Dry" Then
                 FemStages(j).FlowAnalysisType = 0
@@ -214,7 +218,7 @@ Partial Public Class FemSolver
         End While
 
         'flush the streamReader
-        reader.Dispose()
+        End Using
 
     End Sub
 
