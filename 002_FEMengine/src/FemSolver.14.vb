@@ -454,9 +454,13 @@ Partial Public Class FemSolver
                 Dim headCoordinate As New List(Of Double)
                 Dim p As Double
                 For m = 0 To n - 1
-                    ' Passes pressure head (H - y) without the unit weight. Elevation is always
-                    ' taken from y here.
-                    p = (H(elements(i).nodesId(m) - 1) - Nodes(elements(i).nodesId(m) - 1).y)
+                    ' Passes pressure head (H - elevation) without the unit weight. Elevation is
+                    ' taken from z in 3D and from y in 2D.
+                    If elements(i).Is3D Then
+                        p = (H(elements(i).nodesId(m) - 1) - Nodes(elements(i).nodesId(m) - 1).z)
+                    Else
+                        p = (H(elements(i).nodesId(m) - 1) - Nodes(elements(i).nodesId(m) - 1).y)
+                    End If
                     headCoordinate.Add(p)
                 Next
                 elements(i).updateKrel(headCoordinate)
