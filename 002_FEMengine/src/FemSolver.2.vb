@@ -25,12 +25,12 @@ Partial Public Class FemSolver
     ''' with the same element order and count.
     ''' </summary>
     Sub LoadFromStage(ByRef istage As Integer)
-        Dim sr As New StreamReader(outputUrl & Convert.ToString("/OUTstressStrainState" & istage & ".txt"))
-        Dim i As Integer
-        For i = 0 To elements.Count - 1
-            elements(i).overwriteStressStrainState(sr)
-        Next
-        sr.Dispose()
+        Using sr As New StreamReader(outputUrl & Convert.ToString("/OUTstressStrainState" & istage & ".txt"))
+            Dim i As Integer
+            For i = 0 To elements.Count - 1
+                elements(i).overwriteStressStrainState(sr)
+            Next
+        End Using
     End Sub
 
 
@@ -303,11 +303,11 @@ Partial Public Class FemSolver
             Next
         Next
         For j = 0 To FemStages(stageId).ChangedStrengthElement.Count - 1
-            Dim c = FemStages(stageId).ChangedStrength(j).c
-            Dim phi = FemStages(stageId).ChangedStrength(j).phi * (2 * System.Math.PI) / 360
-            Dim psi = FemStages(stageId).ChangedStrength(j).psi * (2 * System.Math.PI) / 360
+            Dim c = FemStages(stageId).ChangedStrengthElement(j).c
+            Dim phi = FemStages(stageId).ChangedStrengthElement(j).phi * (2 * System.Math.PI) / 360
+            Dim psi = FemStages(stageId).ChangedStrengthElement(j).psi * (2 * System.Math.PI) / 360
             For i = 0 To 2
-                elements(FemStages(stageId).ChangedStrengthElement(j).Eleid).ModifyStrengthOnlyVals(i, c, phi, psi)
+                elements(FemStages(stageId).ChangedStrengthElement(j).Eleid - 1).ModifyStrengthOnlyVals(i, c, phi, psi)
             Next
         Next
 
