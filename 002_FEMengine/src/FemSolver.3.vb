@@ -34,7 +34,8 @@ Partial Public Class FemSolver
         ' start point of every substep target.
         createGlobalF(stepu, pastthermostep)
 
-        Do While distanceDone + distancestep <= 1
+        Do While distanceDone < 1
+            distancestep = Math.Min(distancestep, Math.Round(1 - distanceDone, 7))
             reduceStep = 0
             ' Resetting tolerance above any threshold guarantees the solver loop runs at least
             ' once.
@@ -79,7 +80,7 @@ Partial Public Class FemSolver
                 Me.OutPutNonConvergingNodes(distancestep, New List(Of Integer))
                 Exit Do
             ElseIf Not FailedToconverge Then
-                ' Rounding to 7 digits keeps the sum of fractions exact enough for the <= 1 test.
+                ' Rounding to 7 digits keeps the sum of fractions exact enough for the < 1 test.
                 ' For example, 0.1 + 0.2 becomes 0.3 rather than 0.30000000000000004.
                 distanceDone = Math.Round(distanceDone + distancestep, 7)
                 For i2 = 0 To Ndofs - 1
@@ -125,11 +126,11 @@ Partial Public Class FemSolver
                 " at " & iterations & " iterations.")
                 Exit Sub
             End If
-            ' Failure needs both conditions: more than MaxIterations iterations, and a residual
+            ' Failure needs a NaN residual, or both conditions: more than MaxIterations iterations, and a residual
             ' drop over the last two iterations below 0.005 of the denominator. Reading Count - 3
             ' requires MaxIterations to be at least 2.
-            If (iterations > Me.MaxIterations) AndAlso
-        ((tempresults(tempresults.Count - 3) - (tempresults(tempresults.Count - 1))) / RelativeTolDenominator) < 0.005 Then
+            If Double.IsNaN(tolerance) OrElse ((iterations > Me.MaxIterations) AndAlso
+        ((tempresults(tempresults.Count - 3) - (tempresults(tempresults.Count - 1))) / RelativeTolDenominator) < 0.005) Then
                 ConsoleWrite("Stage failed to Converge after " & iterations & " iterations, with tolerance:" & tolerance / RelativeTolDenominator)
                 FailedToconverge = -1
                 Exit Sub
@@ -166,7 +167,7 @@ Partial Public Class FemSolver
             iterations += 1
             tempresults.Add(tolerance)
 
-            If iterations > Me.MaxIterations Then
+            If iterations > Me.MaxIterations Or Double.IsNaN(tolerance) Then
                 ConsoleWrite("Stage failed to Converge after " & iterations & " iterations, with tolerance:" & tolerance / RelativeTolDenominator)
                 FailedToconverge = -1
                 Exit Sub
@@ -201,7 +202,7 @@ Partial Public Class FemSolver
 
 
             ' This dynamic variant caps iterations at a fixed 100 instead of MaxIterations.
-            If iterations > 100 Then
+            If iterations > 100 Or Double.IsNaN(tolerance) Then
                 ConsoleWrite("Stage failed to Converge after " & iterations & " iterations, with tolerance:" & tolerance / RelativeTolDenominator)
                 FailedToconverge = -1
                 Exit Sub

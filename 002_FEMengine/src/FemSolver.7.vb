@@ -230,7 +230,7 @@ ByRef loadvector As Double(), ByRef po As Double(), ByRef tolerance As Double, B
                 tcheck = False
                 ' Failure is declared after MaxIterations + 1 assemblies. Elements are still
                 ' updated before leaving.
-                If iteration > MaxIterations Then
+                If iteration > MaxIterations Or Double.IsNaN(tolerance) Then
                     ConsoleWrite("Stage failed to Converge" & " after " & iteration & " iterations, with tolerance:" & tolerance / RelativeTolDenominator)
                     For i = 0 To elements.Count - 1
                         If elements(i).isElementOn Then
