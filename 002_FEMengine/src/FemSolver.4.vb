@@ -35,8 +35,8 @@ Partial Public Class FemSolver
         Else
             ' A is assigned only on this branch. When the first check converges, A stays Nothing
             ' and the loop never runs.
-            Call assemble_initial_Dynamic_stiffness_PardisoSymm(A, dt)
             StartTime = Now()
+            Call assemble_initial_Dynamic_stiffness_PardisoSymm(A, dt)
             t_Kassembly += Now().Subtract(StartTime).TotalSeconds
         End If
         Dim w As New DenseVector(NfreeDofs)
@@ -164,9 +164,9 @@ Partial Public Class FemSolver
 
 
         Dim xt(0 To NfreeDofs - 1) As Double
-        ' The release happens only when the loop ends unconverged. This guard also keeps a Nothing
+        ' The release happens whenever A was assembled here. This guard keeps a Nothing
         ' A from being touched when the first check converged.
-        If tolerance >= SubstepingTolerance * RelativeTolDenominator Then Call A.ReleaseMemory(bb, xt)
+        If A IsNot Nothing Then Call A.ReleaseMemory(bb, xt)
     End Sub
     ''' <summary>
     ''' Same iteration as above, but A is factored by the caller and is not released here.
