@@ -414,8 +414,8 @@ Partial Public Class FemSolver
             Next i
             'Continues After Solving
             For i = 0 To NDofs - 1
-                If SlavingMap(MappingSchemeInv(i)) <> -1 Then ' If DoF is slaved
-                    du(i) = du(i) + duTotal(SlavingMap(MappingSchemeInv(i)))
+                If SlavingMap(i) <> -1 Then ' If DoF is slaved
+                    du(i) = du(i) + duTotal(SlavingMap(i))
                 Else
                     du(i) = du(i) + duTotal(i)
                 End If
