@@ -215,10 +215,11 @@ Partial Public Class FemSolver
 
         Dim itemp As Integer = -1
         For i = 0 To Npwfree - 1
-            ' Item(0) below needs at least one entry, so a free dof with no contributions is
-            ' reported here first.
+            ' A free dof with no contributions is reported and stored with no entries.
             If rowStorage(i).Count = 0 Then
                 MsgBox(RenumberedDOFtoNodeDOFflow(i))
+                RowIndex(i + 1) = itemp + 1
+                Continue For
             End If
             itemp += 1
             ColumnIndex(itemp) = rowStorage(i).Item(0)

@@ -437,10 +437,11 @@ Partial Public Class FemSolver
         Dim count_N As Integer = -1
 
         For i = 0 To NfreeDofs - 1
-            ' Every free row must hold at least one entry, because entry 0 is read right after
-            ' this.
+            ' An empty free row is reported by its node-dof and stored with no entries.
             If RowlistRepository(i).Count = 0 Then
                 MsgBox(RenumberedDOFtoNodeDOF(i))
+                matbeg(i + 1) = count_N + 1 + 1
+                Continue For
             End If
 
             count_N += 1

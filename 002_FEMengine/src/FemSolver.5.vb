@@ -161,9 +161,11 @@ Partial Public Class FemSolver
             'Create the CSR
             For j = 0 To NfreeDofs - 1
                 ' A free DoF that no active element reaches has an empty row. Its node DoF is
-                ' shown to the user.
+                ' shown to the user and the row is stored with no entries.
                 If cordex_sparse(j).Count = 0 Then
                     MsgBox(RenumberedDOFtoNodeDOF(j))
+                    xa(j + 1) = counter + 1
+                    Continue For
                 End If
                 counter += 1
                 ' xa(0) stays 0 from array creation, and xa(j + 1) is one past row j's last merged
@@ -385,6 +387,8 @@ Partial Public Class FemSolver
             For j = 0 To NfreeDofs - 1
                 If cordex_sparse(j).Count = 0 Then
                     MsgBox(RenumberedDOFtoNodeDOF(j))
+                    xa(j + 1) = counter + 1
+                    Continue For
                 End If
                 counter += 1
                 Av(counter) = cordex_sparse(j)(0)
@@ -688,6 +692,8 @@ Partial Public Class FemSolver
         For j = 0 To NfreeDofs - 1
             If cordex_sparse(j).Count = 0 Then
                 MsgBox(RenumberedDOFtoNodeDOF(j))
+                xa(j + 1) = counter + 1
+                Continue For
             End If
             counter += 1
             Av(counter) = cordex_sparse(j)(0)

@@ -190,10 +190,11 @@ Partial Public Class FemSolver
         'the array elements are equal to the elements vector which holds column index.
         'values_matr holds the values for each of the columns in vind.
         For r = 0 To NfreeDofs - 1
-            ' Every free row needs at least one entry because its first entry is read
-            ' unconditionally. An empty row is reported by its node-dof first.
+            ' An empty free row is reported by its node-dof and stored with no entries.
             If vind(r).Count = 0 Then
                 MsgBox(RenumberedDOFtoNodeDOF(r))
+                xa(r + 1) = ctr + 1
+                Continue For
             End If
             ctr += 1 ' starts with 0
             Av(ctr) = vind(r)(0) ' colum index assignment
@@ -717,6 +718,8 @@ Partial Public Class FemSolver
         For r = 0 To NfreeDofs - 1
             If vind(r).Count = 0 Then
                 MsgBox(RenumberedDOFtoNodeDOF(r))
+                xa(r + 1) = ctr + 1 + 1
+                Continue For
             End If
 
             ctr += 1 ' starts with 0
@@ -969,6 +972,8 @@ Partial Public Class FemSolver
         For r = 0 To NfreeDofs - 1
             If vind(r).Count = 0 Then
                 MsgBox(RenumberedDOFtoNodeDOF(r))
+                xa(r + 1) = ctr + 1 + 1
+                Continue For
             End If
 
             ctr += 1 ' starts with 0
