@@ -427,6 +427,7 @@ ByRef Li As Integer(), ByRef Lj As Integer(), ByRef Lv As Double())
                 ' the user.
                 If ixpos(i).Count = 0 Then
                     MsgBox(RenumberedDOFtoNodeDOF(i))
+                    Exit Sub
                 End If
                 count += 1
                 R_ja(count) = ixpos(i)(0)
@@ -484,13 +485,14 @@ ByRef Li As Integer(), ByRef Lj As Integer(), ByRef Lv As Double())
             'Initialize stepsize coefficient s to 1.0
             Dim stepsize As Double = 1.0
             Dim itercount As Integer = 1
+            Dim fullIncr = CType(reactions.Clone(), Double())
             ' Step halving: the trial increment is accepted once the displacement residual norm is
             ' at most tolerance, which is the norm from before the solve. The loop stops after 10
             ' tries, and the last scaled increment is kept even if it never passed.
             Do
                 ' update increment vectors:
                 For i = 0 To reactions.GetUpperBound(0)
-                    reactions(i) = stepsize * reactions(i)
+                    reactions(i) = stepsize * fullIncr(i)
                 Next i
                 Dim ddu = New Double(NDofs - 1) {}
                 For i = 0 To reactions.GetUpperBound(0)
