@@ -84,10 +84,12 @@ Partial Public Class FemSolver
         JJ = -1
         For i2 = 0 To Nconsolfree - 1
             ' Each free pore-pressure dof is expected to belong to at least one active flow
-            ' element. An empty row is reported with a message naming its node dof before its
-            ' first entry is read.
+            ' element. An empty row is reported with a message naming its node dof and is left
+            ' without entries.
             If row(i2).Count = 0 Then
                 MsgBox(RenumberedDOFtoNodeDOFConsol(i2))
+                Hxa(i2 + 1) = JJ + 1
+                Continue For
             End If
             JJ += 1
             Hi(JJ) = i2
@@ -163,6 +165,8 @@ Partial Public Class FemSolver
         For i2 = 0 To Nconsolfree - 1
             If row(i2).Count = 0 Then
                 MsgBox(RenumberedDOFtoNodeDOFConsol(i2))
+                Hxa(i2 + 1) = JJ + 1
+                Continue For
             End If
             JJ += 1
             Hi(JJ) = i2
@@ -345,8 +349,8 @@ Partial Public Class FemSolver
     Public Sub SolveDynamicProblem(ByRef loadpatternid As Integer, ByRef FailedToconverge As Boolean, dt As Double, Nsteps As Integer, ByRef UseSingleFactorization As Boolean)
         ConsoleWrite("Stage:  " & currentStage - 1 & " Dynamic analysis initiation ...")
         Dim loadVector(NfreeDofs - 1) As Double, eqLibfreedofs(NDofs - 1) As Double, Nfixeddofs As Integer
-        ' The static load vector is converted to a free-dof load, which is added to the external
-        ' load at every time step.
+        ' The equilibrium load is the internal force of the stresses at the start of the stage
+        ' (createGlobalF at zero displacement); it is added to the external load at every time step.
         calculateLoadVectorStatic(loadVector, Nfixeddofs)
         Dim Dloadvector(loadVector.GetUpperBound(0)) As Double, DloadVectorAll(NDofs - 1) As Double
         createGlobalF(DloadVectorAll, Dloadvector)
@@ -450,6 +454,7 @@ Partial Public Class FemSolver
         assemble_initial_Dynamic_stiffness_PardisoSymm(DAddress, dt)
 
         For j = 1 To Nsteps
+            Dim stepStart As Date = Now
             Dim lateration As Integer = 0
             Dim dX_predictor As Double()
             Dim FextTotal(NfreeDofs - 1) As Double
@@ -467,16 +472,17 @@ Partial Public Class FemSolver
             If worker.CancellationPending = True Then
                 FailedToconverge = True
                 Call OutPutNonConvergingNodes(False, New List(Of Integer))
+                Call DAddress.ReleaseMemory(New Double(NfreeDofs - 1) {}, New Double(NfreeDofs - 1) {})
                 Exit Sub
             End If
             If FailedToconverge Then
                 Call OutPutNonConvergingNodes(False, New List(Of Integer))
+                Call DAddress.ReleaseMemory(New Double(NfreeDofs - 1) {}, New Double(NfreeDofs - 1) {})
                 Exit Sub
             End If
             Call OutPutDispDyna(dis, currentStage, j) ' Displacements (all dofs) 
             Call updateMinMaxDyna(dis, minDisp, maxDisp, minstresses)
-            StartTime = Now
-            t_Dyna += (Now().Subtract(StartTime).TotalSeconds)
+            t_Dyna += (Now().Subtract(stepStart).TotalSeconds)
         Next
 
         Dim DirichletDofs(NfreeDofs - 1) As Double
@@ -527,10 +533,12 @@ Partial Public Class FemSolver
             If worker.CancellationPending = True Then
                 FailedToconverge = True
                 Call OutPutNonConvergingNodes(False, New List(Of Integer))
+                Call DAddress.ReleaseMemory(New Double(NfreeDofs - 1) {}, New Double(NfreeDofs - 1) {})
                 Exit Sub
             End If
             If FailedToconverge Then
                 Call OutPutNonConvergingNodes(False, New List(Of Integer))
+                Call DAddress.ReleaseMemory(New Double(NfreeDofs - 1) {}, New Double(NfreeDofs - 1) {})
                 Exit Sub
             End If
             Call OutPutDispDyna(dis, currentStage, j) ' Displacements (all dofs) 
