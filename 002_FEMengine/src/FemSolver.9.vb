@@ -230,6 +230,7 @@ Partial Public Class FemSolver
     Sub input2DNodesAndConstraints(ByVal urlnodes As String, ByVal urlConstraints As String)
         Dim FilePath = urlnodes
         Dim reader As StreamReader = New StreamReader(FilePath)
+        Try
 
         Dim idn As Integer
         While Not reader.EndOfStream
@@ -248,10 +249,13 @@ Partial Public Class FemSolver
                 addNode(nd)
             End If
         End While
+        Finally
         reader.Dispose()
+        End Try
 
         FilePath = urlConstraints
         reader = New StreamReader(FilePath)
+        Try
 
         While Not reader.EndOfStream
             Dim line As String = reader.ReadLine()
@@ -277,18 +281,20 @@ Partial Public Class FemSolver
                 AddnodeRestrains2D(id, dofsr)
             End If
         End While
+        Finally
         reader.Dispose()
+        End Try
     End Sub
 
     Sub inputMaterials(ByVal urlMaterials As String)
         Dim FilePath = urlMaterials
         Dim reader As StreamReader = New StreamReader(FilePath)
+        Try
         While Not reader.EndOfStream
             Dim line As String = reader.ReadLine()
             Dim values() As String = line.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
-            ' Single-token lines are skipped, but an empty line leaves values empty and values(0)
-            ' raises an index error.
-            If values.GetUpperBound(0) = 0 Then Continue While
+            ' Empty and single-token lines are skipped.
+            If values.GetUpperBound(0) <= 0 Then Continue While
             If values(0) = "ElasticOpt" Then
                 ' The position of the "undrained" keyword depends on the model. The field after it
                 ' is passed on only in the undrained case.
@@ -381,6 +387,8 @@ Partial Public Class FemSolver
                 ConsoleWarning("Unknown Material tag.Material entry Ignored..")
             End If
         End While
+        Finally
         reader.Dispose()
+        End Try
     End Sub
 End Class
