@@ -305,9 +305,8 @@ Partial Public Class FemSolver
         Dim NFreeFound As Integer
         Dim NconstFound As Integer
         Dim NinactiveFound As Integer
-        ' The counts come from list lengths, not from the markings. Each node must appear at most
-        ' once across imposeHnodesFlow and DeactivateNodesFlow, or the three numbering ranges
-        ' overlap.
+        ' The counts are rebuilt from the final markings below, so a node listed in several lists
+        ' is counted once.
         NpwConstrained = FemStages(currentStage).imposeHnodesFlow.Count
         NpwInactive = FemStages(currentStage).DeactivateNodesFlow.Count
         Npwfree = Nodes.Count - NpwInactive - NpwConstrained
@@ -326,6 +325,24 @@ Partial Public Class FemSolver
             ' Runs after the imposed-head loop, so a deactivated node ends up inactive even when
             ' it also has an imposed head.
             flowNode(FemStages(currentStage).DeactivateNodesFlow(i) - 1) = 2
+        Next
+
+        ' Slave nodes are marked inactive last; their head is recovered from the master.
+        For i = 0 To FemStages(currentStage).equalDofsFlow.Count - 1
+            flowNode(FemStages(currentStage).equalDofsFlow(i).SlaveNodeId - 1) = 2
+        Next
+
+        NpwConstrained = 0
+        NpwInactive = 0
+        Npwfree = 0
+        For i = 0 To flowNode.Count - 1
+            If flowNode(i) = 0 Then
+                Npwfree += 1
+            ElseIf flowNode(i) = 1 Then
+                NpwConstrained += 1
+            ElseIf flowNode(i) = 2 Then
+                NpwInactive += 1
+            End If
         Next
 
         ' Codes are 0 free, 1 imposed head, 2 inactive. Each group is numbered after the previous
