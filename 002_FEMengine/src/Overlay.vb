@@ -183,6 +183,8 @@ Public Class Overlay
         ' The history ratio can only go down. It starts at 1.0 and is committed only by update.
         If (GoverGmaxDPs < GoverGmaxHistory) Then
             GoverGmaxHistoryTemp = GoverGmaxDPs
+        Else
+            GoverGmaxHistoryTemp = GoverGmaxHistory
         End If
         HTempVec(0) = vappoH(0, 0)
         HTempVec(1) = vappoH(1, 1)
@@ -321,6 +323,8 @@ Public Class Overlay
         HTempVec(2) = newHVec(2, 2)
         If (GoverGmaxDPs < GoverGmaxHistory) Then
             GoverGmaxHistoryTemp = GoverGmaxDPs
+        Else
+            GoverGmaxHistoryTemp = GoverGmaxHistory
         End If
         etotTemp(0) = etot(0) + de(0)
         etotTemp(1) = etot(1) + de(1)
@@ -379,6 +383,7 @@ Public Class Overlay
         Me.HVec(4) = Me.HTempVec(4)
         Me.HVec(5) = Me.HTempVec(5)
         Me.SexcessPore = Me.SexcessPoreTemp
+        Me.E = 2 * Me.G * (1 + Me.v)
         Me.G = Me.E / 2 / (1 + Me.v)
         Me.K = Me.E / 3 / (1 - 2 * Me.v)
     End Sub

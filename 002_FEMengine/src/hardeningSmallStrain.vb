@@ -167,9 +167,8 @@ Public Class hardeningSmallStrain
         ' G must come first, because the trial stress, K and the tangent all use it; this call
         ' also fills HTempVec.
         Me.G = Me.CalculationSmallStrainStiffness(deai, Me.G0)
-        ' Keeps the lowest G/G0 reached. It only decreases, since nothing resets
-        ' GoverGmaxHistoryTemp.
-        GoverGmaxHistoryTemp = Min(Me.G / Me.G0, GoverGmaxHistoryTemp)
+        ' Keeps the lowest G/G0 reached, taken from the accepted history on every trial.
+        GoverGmaxHistoryTemp = Min(Me.G / Me.G0, GoverGmaxHistory)
 
         Me.K = 2 * G * (1 + v) / 3 / (1 - 2 * v)
 
@@ -621,7 +620,7 @@ Public Class hardeningSmallStrain
         depai(5) = 0
 
         Me.G = Me.CalculationSmallStrainStiffness(depai, Me.G0)
-        GoverGmaxHistoryTemp = Min(Me.G / Me.G0, GoverGmaxHistoryTemp)
+        GoverGmaxHistoryTemp = Min(Me.G / Me.G0, GoverGmaxHistory)
 
         Me.K = 2 * G * (1 + v) / 3 / (1 - 2 * v) 'new
         Dim stotr(2) As Double
