@@ -99,7 +99,7 @@ Partial Public Class SandDafalias
 
         Dim smean As Double = (ss(0) + ss(1) + ss(2)) / 3
 
-        Dim SIGMA(5) As Double
+        Dim SIGMA() As Double = ss
 
         Sn(0) = SIGMA(0)
         Sn(1) = SIGMA(1)
@@ -189,7 +189,7 @@ Partial Public Class SandDafalias
     End Function
     Public Overrides Sub overwritestressStrainState(ByRef words() As String, ByRef z As Integer)
 
-        Dim counter As Integer = 12 * z + 1
+        Dim counter As Integer = 13 * z + 1
         For i = 0 To 5
             etot(i) = CDbl(words(counter))
             ' Temporary copies are restored too, so an update() before the next calculation keeps
