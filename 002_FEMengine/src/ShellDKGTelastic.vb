@@ -158,12 +158,13 @@ Public Class shellDKGTelastic
             xsj(1, 0) = getNs(j).DotProduct(xl)
             xsj(1, 1) = getNs(j).DotProduct(yl)
             ' Abs keeps the integration weight positive whatever the node order.
-            detjt_xy = Math.Abs(xsj(0, 0) * xsj(1, 1) - xsj(1, 0) * xsj(0, 1))
+            Dim detSigned As Double = xsj(0, 0) * xsj(1, 1) - xsj(1, 0) * xsj(0, 1)
+            detjt_xy = Math.Abs(detSigned)
             Dim invjact As DenseMatrix = DenseMatrix.Create(2, 2, 0)
-            invjact(0, 0) = xsj(1, 1) / detjt_xy
-            invjact(1, 1) = xsj(0, 0) / detjt_xy
-            invjact(0, 1) = -xsj(0, 1) / detjt_xy
-            invjact(1, 0) = -xsj(1, 0) / detjt_xy
+            invjact(0, 0) = xsj(1, 1) / detSigned
+            invjact(1, 1) = xsj(0, 0) / detSigned
+            invjact(0, 1) = -xsj(0, 1) / detSigned
+            invjact(1, 0) = -xsj(1, 0) / detSigned
 
             B(j)(0, 0) = invjact(0, 0) * getNr(j)(0) + invjact(0, 1) * getNs(j)(0)
             B(j)(0, 6) = invjact(0, 0) * getNr(j)(1) + invjact(0, 1) * getNs(j)(1)
@@ -199,12 +200,15 @@ Public Class shellDKGTelastic
             ' every point.
             Kstiff += B(i).TransposeThisAndMultiply(D).Multiply(B(i)).Multiply(detjt_xy * w_gp(i) / 2)
         Next
-        ' Adds a fixed 0.1 to global indices 5, 11 and 17. After the T transform, these are each
-        ' node's rotation about the global z axis, not about v3. The value does not scale with E,
-        ' h or element size.
-        Kstiff(5, 5) += 0.1
-        Kstiff(11, 11) += 0.1
-        Kstiff(17, 17) += 0.1
+        ' Adds a fixed 0.1 penalty on each node's rotation about v3, placed on the global rotation
+        ' DOFs through v3 v3^T. The value does not scale with E, h or element size.
+        For nd = 0 To 2
+            For ia = 0 To 2
+                For ib = 0 To 2
+                    Kstiff(6 * nd + 3 + ia, 6 * nd + 3 + ib) += 0.1 * v3(ia) * v3(ib)
+                Next
+            Next
+        Next
         ' area equals detjt_xy / 2. The mass matrix and damping must follow the build of Kstiff
         ' because damping reads the stiffness.
         InitializeMassMatrix(detjt_xy / 2)
