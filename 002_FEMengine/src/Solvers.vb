@@ -18,7 +18,7 @@ Module Solvers
     ''' <summary>
     ''' This writes the sparse system as four text files in resultsUrl, one value per line, then
     ''' runs DeepFEMvs.exe from analysisUrl and blocks until it exits. Values are formatted with the
-    ''' current culture.
+    ''' invariant culture.
     ''' </summary>
     Public Sub superLU(ByRef xa() As Integer,
                        ByRef Cls() As Integer,
@@ -52,13 +52,13 @@ Module Solvers
 
         Using writer As StreamWriter = New StreamWriter(resultsUrl + Convert.ToString("/vS.txt"))
             For i As Integer = 0 To NNZ - 1
-                writer.WriteLine(Vs(i))
+                writer.WriteLine(Vs(i).ToString(System.Globalization.CultureInfo.InvariantCulture))
             Next i
         End Using
 
         Using writer As StreamWriter = New StreamWriter(resultsUrl + Convert.ToString("/b.txt"))
             For i As Integer = 0 To loadvector.Count() - 1
-                writer.WriteLine(loadvector(i))
+                writer.WriteLine(loadvector(i).ToString(System.Globalization.CultureInfo.InvariantCulture))
             Next i
         End Using
 
@@ -89,6 +89,7 @@ Module Solvers
 
         ' Check the exit code (optional)
         Dim exitCode As Integer = myProcess.ExitCode
+        myProcess.Dispose()
         ' A nonzero exit code is only shown in a message box; the sub still returns normally.
         If exitCode <> 0 Then
             MsgBox("SuperLU solver crushed. error code: " & exitCode)
@@ -129,7 +130,7 @@ Module Solvers
             ' This line writes all buffered content to the MemoryStream
             writer.Flush()
             ' False means an existing file is overwritten rather than appended to.
-            Dim fs As New System.IO.StreamWriter(resultsUrl + Convert.ToString("/xa.txt"), False, System.Text.Encoding.UTF8, 65536)
+            Dim fs As New System.IO.StreamWriter(resultsUrl + Convert.ToString("/xa.txt"), False, New System.Text.UTF8Encoding(False), 65536)
             ' WriteTo copies the raw bytes straight onto the file stream, bypassing fs as a text
             ' writer, so the text is encoded only once; Close then flushes and closes the file.
             ms.WriteTo(fs.BaseStream)
@@ -149,7 +150,7 @@ Module Solvers
 
             ' This line writes all buffered content to the MemoryStream
             writer.Flush()
-            Dim fs As New System.IO.StreamWriter(resultsUrl + Convert.ToString("/asup.txt"), False, System.Text.Encoding.UTF8, 65536)
+            Dim fs As New System.IO.StreamWriter(resultsUrl + Convert.ToString("/asup.txt"), False, New System.Text.UTF8Encoding(False), 65536)
             ms.WriteTo(fs.BaseStream)
             fs.Close()
         End Using
@@ -160,12 +161,12 @@ Module Solvers
             writer.AutoFlush = False
 
             For i As Integer = 0 To NNZ - 1
-                writer.WriteLine(Vs(i))
+                writer.WriteLine(Vs(i).ToString(System.Globalization.CultureInfo.InvariantCulture))
             Next i
 
             ' This line writes all buffered content to the MemoryStream
             writer.Flush()
-            Dim fs As New System.IO.StreamWriter(resultsUrl + Convert.ToString("/vS.txt"), False, System.Text.Encoding.UTF8, 65536)
+            Dim fs As New System.IO.StreamWriter(resultsUrl + Convert.ToString("/vS.txt"), False, New System.Text.UTF8Encoding(False), 65536)
             ms.WriteTo(fs.BaseStream)
             fs.Close()
         End Using
@@ -178,13 +179,13 @@ Module Solvers
 
             ' Speed optimization using buffering
             For i As Integer = 0 To loadvector.Count() - 1
-                writer.WriteLine(loadvector(i))
+                writer.WriteLine(loadvector(i).ToString(System.Globalization.CultureInfo.InvariantCulture))
             Next i
 
 
             ' This line writes all buffered content to the MemoryStream
             writer.Flush()
-            Dim fs As New System.IO.StreamWriter(resultsUrl + Convert.ToString("/b.txt"), False, System.Text.Encoding.UTF8, 65536)
+            Dim fs As New System.IO.StreamWriter(resultsUrl + Convert.ToString("/b.txt"), False, New System.Text.UTF8Encoding(False), 65536)
             ms.WriteTo(fs.BaseStream)
             fs.Close()
 
@@ -210,6 +211,7 @@ Module Solvers
 
         ' Check the exit code (optional)
         Dim exitCode As Integer = myProcess.ExitCode
+        myProcess.Dispose()
         If exitCode <> 0 Then
             MsgBox("SuperLU solver crushed. error code: " & exitCode)
         End If
@@ -229,7 +231,7 @@ Module Solvers
 
         Using writer As StreamWriter = New StreamWriter(resultsUrl + Convert.ToString("/b.txt"))
             For i As Integer = 0 To loadvector.Count() - 1
-                writer.WriteLine(loadvector(i))
+                writer.WriteLine(loadvector(i).ToString(System.Globalization.CultureInfo.InvariantCulture))
             Next i
         End Using
 
@@ -250,6 +252,7 @@ Module Solvers
 
         ' Check the exit code (optional)
         Dim exitCode As Integer = myProcess.ExitCode
+        myProcess.Dispose()
         If exitCode <> 0 Then
             MsgBox("SuperLU solver crushed. error code: " & exitCode)
         End If
