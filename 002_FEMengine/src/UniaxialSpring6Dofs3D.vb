@@ -31,43 +31,44 @@ Public Class UniaxialSpring6Dofs3D
         'Populate elemental stiffness matrix
         '###################################################
         'First col of Matrix
-        Klocal(0, 0) = UniaxialLaws(0).getK(du(0, 0))
+        Klocal(0, 0) = UniaxialLaws(0).getK(du(0, 0) - du(6, 0))
         ' Each DOF adds the block [K, -K; -K, K] at (k, k+6). Each row sums to zero, so moving
         ' both nodes equally gives no force. For example, K = 500 gives row k = [500, -500].
-        Klocal(0, 6) = -UniaxialLaws(0).getK(du(0, 0))
-        Klocal(6, 0) = -UniaxialLaws(0).getK(du(0, 0))
-        Klocal(6, 6) = UniaxialLaws(0).getK(du(0, 0))
+        Klocal(0, 6) = -UniaxialLaws(0).getK(du(0, 0) - du(6, 0))
+        Klocal(6, 0) = -UniaxialLaws(0).getK(du(0, 0) - du(6, 0))
+        Klocal(6, 6) = UniaxialLaws(0).getK(du(0, 0) - du(6, 0))
         'Second col of Matrix
-        Klocal(1, 1) = UniaxialLaws(1).getK(du(1, 0))
-        Klocal(1, 7) = -UniaxialLaws(1).getK(du(1, 0))
-        Klocal(7, 1) = -UniaxialLaws(1).getK(du(1, 0))
-        Klocal(7, 7) = UniaxialLaws(1).getK(du(1, 0))
+        Klocal(1, 1) = UniaxialLaws(1).getK(du(1, 0) - du(7, 0))
+        Klocal(1, 7) = -UniaxialLaws(1).getK(du(1, 0) - du(7, 0))
+        Klocal(7, 1) = -UniaxialLaws(1).getK(du(1, 0) - du(7, 0))
+        Klocal(7, 7) = UniaxialLaws(1).getK(du(1, 0) - du(7, 0))
         'Third col of Matrix
-        Klocal(2, 2) = UniaxialLaws(2).getK(du(2, 0))
-        Klocal(2, 8) = -UniaxialLaws(2).getK(du(2, 0))
-        Klocal(8, 2) = -UniaxialLaws(2).getK(du(2, 0))
-        Klocal(8, 8) = UniaxialLaws(2).getK(du(2, 0))
+        Klocal(2, 2) = UniaxialLaws(2).getK(du(2, 0) - du(8, 0))
+        Klocal(2, 8) = -UniaxialLaws(2).getK(du(2, 0) - du(8, 0))
+        Klocal(8, 2) = -UniaxialLaws(2).getK(du(2, 0) - du(8, 0))
+        Klocal(8, 8) = UniaxialLaws(2).getK(du(2, 0) - du(8, 0))
         'Fourth col of Matrix
-        Klocal(3, 3) = UniaxialLaws(3).getK(du(3, 0))
-        Klocal(3, 9) = -UniaxialLaws(3).getK(du(3, 0))
-        Klocal(9, 3) = -UniaxialLaws(3).getK(du(3, 0))
-        Klocal(9, 9) = UniaxialLaws(3).getK(du(3, 0))
+        Klocal(3, 3) = UniaxialLaws(3).getK(du(3, 0) - du(9, 0))
+        Klocal(3, 9) = -UniaxialLaws(3).getK(du(3, 0) - du(9, 0))
+        Klocal(9, 3) = -UniaxialLaws(3).getK(du(3, 0) - du(9, 0))
+        Klocal(9, 9) = UniaxialLaws(3).getK(du(3, 0) - du(9, 0))
         'Fifth col of Matrix
-        Klocal(4, 4) = UniaxialLaws(4).getK(du(4, 0))
-        Klocal(4, 10) = -UniaxialLaws(4).getK(du(4, 0))
-        Klocal(10, 4) = -UniaxialLaws(4).getK(du(4, 0))
-        Klocal(10, 10) = UniaxialLaws(4).getK(du(4, 0))
+        Klocal(4, 4) = UniaxialLaws(4).getK(du(4, 0) - du(10, 0))
+        Klocal(4, 10) = -UniaxialLaws(4).getK(du(4, 0) - du(10, 0))
+        Klocal(10, 4) = -UniaxialLaws(4).getK(du(4, 0) - du(10, 0))
+        Klocal(10, 10) = UniaxialLaws(4).getK(du(4, 0) - du(10, 0))
         'Final col of Matrix
-        Klocal(5, 5) = UniaxialLaws(5).getK(du(5, 0))
-        Klocal(5, 11) = -UniaxialLaws(5).getK(du(5, 0))
-        Klocal(11, 5) = -UniaxialLaws(5).getK(du(5, 0))
-        Klocal(11, 11) = UniaxialLaws(5).getK(du(5, 0))
+        Klocal(5, 5) = UniaxialLaws(5).getK(du(5, 0) - du(11, 0))
+        Klocal(5, 11) = -UniaxialLaws(5).getK(du(5, 0) - du(11, 0))
+        Klocal(11, 5) = -UniaxialLaws(5).getK(du(5, 0) - du(11, 0))
+        Klocal(11, 11) = UniaxialLaws(5).getK(du(5, 0) - du(11, 0))
         'Update Stresses in the elemental model
         For i As Integer = 0 To 5
             ' The law acts on relative displacement, node i minus node j. For example, du(0) =
             ' 0.003 and du(6) = 0.001 give idisp = 0.002.
             idisp = du(i, 0) - du(i + 6, 0)
             Fitemp(i, 0) = UniaxialLaws(i).getF(idisp)
+            Fitemp(i + 6, 0) = -Fitemp(i, 0)
         Next
         ' Fitemp is a shared field that every call overwrites. Cloning it keeps the caller's Fin
         ' separate from later calls.
@@ -120,6 +121,7 @@ Public Class UniaxialSpring6Dofs3D
             ' is elastic.
             idisp = du(i, 0) - du(i + 6, 0)
             Fitemp(i, 0) = UniaxialLaws(i).getF(idisp)
+            Fitemp(i + 6, 0) = -Fitemp(i, 0)
         Next
         Fin = Fitemp.Clone
     End Sub
@@ -172,6 +174,7 @@ Public Class UniaxialSpring6Dofs3D
         For i As Integer = 0 To 5
             idisp = du(i, 0) - du(i + 6, 0)
             Fitemp(i, 0) = UniaxialLaws(i).getF(idisp)
+            Fitemp(i + 6, 0) = -Fitemp(i, 0)
         Next
         Fin = Fitemp.Clone
 
