@@ -93,6 +93,7 @@ Public Class VonMisesOpt
             etotTemp(1) = etot(1) + de(1)
             etotTemp(2) = etot(2)
             etotTemp(5) = etot(5) + de(2) / 2
+            etotalplasticTemp = etotalplastic
             IsYielded = False
             Return
         Else
@@ -124,7 +125,7 @@ Public Class VonMisesOpt
             etotTemp(1) = etot(1) + de(1)
             etotTemp(2) = etot(2)
             etotTemp(5) = etot(5) + de(2) / 2
-            etotalplasticTemp = etotalplasticTemp + dg
+            etotalplasticTemp = etotalplastic + dg
         End If
 
     End Sub
