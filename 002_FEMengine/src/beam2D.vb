@@ -277,7 +277,7 @@ msh:
 
         Dim Fe As New DenseMatrix(6, 1)
         Fe = GetEquivNodalForcesDist(L, 0, L, DistributedLoad(0) + ExternalDispLoad(0), DistributedLoad(1) + ExternalDispLoad(1))
-        s = T.Multiply(Fi - Fe)
+        s = T.Multiply(Fi - T.Multiply(Fe))
 
         Dim sline As String = ""
         For j = 1 To s.RowCount
@@ -318,6 +318,7 @@ msh:
     Public Overrides Function getDistributedLoad()
         Dim Fe As New DenseMatrix(6, 1)
         Fe = GetEquivNodalForcesDist(L, 0, L, DistributedLoad(0) + ExternalDispLoad(0), DistributedLoad(1) + ExternalDispLoad(1))
+        ' Turned by T, not its transpose: the wall loads that part 003 writes (trapezoidload) take this direction.
         Return T.Multiply(Fe)
     End Function
     Public Overrides Sub addDistributedLoad(ByVal p1 As Double, ByVal p2 As Double)
