@@ -57,7 +57,8 @@ Public Class diagnosticCad
     End Sub
     Public Sub draw(ByRef illustration As PictureBox, ByRef graphics As Graphics, stage As Integer, type As Integer)
         Dim currentContext = BufferedGraphicsManager.Current
-        Dim myBuffered As BufferedGraphics = currentContext.Allocate(illustration.CreateGraphics, illustration.DisplayRectangle)
+        Dim controlGraphics As Graphics = illustration.CreateGraphics
+        Dim myBuffered As BufferedGraphics = currentContext.Allocate(controlGraphics, illustration.DisplayRectangle)
         ''clear canvas
         myBuffered.Graphics.Clear(illustration.BackColor)
         myBuffered.Graphics.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
@@ -69,6 +70,8 @@ Public Class diagnosticCad
         End If
         ''''draw in canvas
         myBuffered.Render(graphics)
+        myBuffered.Dispose()
+        controlGraphics.Dispose()
     End Sub
 
 
@@ -89,16 +92,16 @@ Public Class diagnosticCad
         For i = 0 To nodes.Count - 1
             ' A diameter of 8/scale world units keeps every marker 8 pixels wide at any zoom.
             ' Later loops paint over these, so purple then red win.
-            drawFillCircle(mybuffer, Brushes.LightBlue, New Pen(Color.Black), window.Width / 2, window.Height / 2, 8 / scale, nodes(i).x, nodes(i).y)
+            drawFillCircle(mybuffer, Brushes.LightBlue, Pens.Black, window.Width / 2, window.Height / 2, 8 / scale, nodes(i).x, nodes(i).y)
         Next
         '''''''''' draw 2 support '''''''''''''''''
         Dim restrnodes As List(Of node2d) = femSolver.getrestrainedNodes
         For i = 0 To restrnodes.Count - 1
-            drawFillCircle(mybuffer, Brushes.Purple, New Pen(Color.Black), window.Width / 2, window.Height / 2, 8 / scale, restrnodes(i).x, restrnodes(i).y)
+            drawFillCircle(mybuffer, Brushes.Purple, Pens.Black, window.Width / 2, window.Height / 2, 8 / scale, restrnodes(i).x, restrnodes(i).y)
         Next
         Dim deactNodes As List(Of node2d) = femSolver.getDeactivateNodes
         For i = 0 To deactNodes.Count - 1
-            drawFillCircle(mybuffer, Brushes.Red, New Pen(Color.Black), window.Width / 2, window.Height / 2, 8 / scale, deactNodes(i).x, deactNodes(i).y)
+            drawFillCircle(mybuffer, Brushes.Red, Pens.Black, window.Width / 2, window.Height / 2, 8 / scale, deactNodes(i).x, deactNodes(i).y)
         Next
     End Sub
     Public Sub drawFEMflow(ByRef window As PictureBox, ByRef mybuffer As BufferedGraphics, ByRef stg As Integer)
@@ -115,16 +118,16 @@ Public Class diagnosticCad
         Next
         Dim nodes As List(Of node2d) = femSolver.getNodes
         For i = 0 To nodes.Count - 1
-            drawFillCircle(mybuffer, Brushes.LightBlue, New Pen(Color.Black), window.Width / 2, window.Height / 2, 8 / scale, nodes(i).x, nodes(i).y)
+            drawFillCircle(mybuffer, Brushes.LightBlue, Pens.Black, window.Width / 2, window.Height / 2, 8 / scale, nodes(i).x, nodes(i).y)
         Next
         Dim deactNodes As List(Of node2d) = femSolver.getDeactivateNodesFlow
         For i = 0 To deactNodes.Count - 1
-            drawFillCircle(mybuffer, Brushes.Red, New Pen(Color.Black), window.Width / 2, window.Height / 2, 8 / scale, deactNodes(i).x, deactNodes(i).y)
+            drawFillCircle(mybuffer, Brushes.Red, Pens.Black, window.Width / 2, window.Height / 2, 8 / scale, deactNodes(i).x, deactNodes(i).y)
         Next
         Dim Hobc As List(Of node2d) = femSolver.getHonodes
         For i = 0 To Hobc.Count - 1
             ' Drawn last so yellow stays visible over red nodes.
-            drawFillCircle(mybuffer, Brushes.Yellow, New Pen(Color.Black), window.Width / 2, window.Height / 2, 8 / scale, Hobc(i).x, Hobc(i).y)
+            drawFillCircle(mybuffer, Brushes.Yellow, Pens.Black, window.Width / 2, window.Height / 2, 8 / scale, Hobc(i).x, Hobc(i).y)
         Next
     End Sub
 
