@@ -254,7 +254,14 @@ Public Class hardeningOpt
             Dim phimob As Double
             ' This is the mobilised sin(phi) of the last committed stress. The 1e-7 keeps the
             ' denominator non-zero for co = 0 and a stress-free state.
-            phimob = (stot(indp) - stot(indr)) * sinphi / (-sinphi * (stot(indp) + stot(indr)) + 2 * co * cosphi + 0.0000001)
+            Dim stp(2) As Double
+            Dim stproj(2, 1) As Double
+            Dim strep As Boolean
+            spec2D(stot(0), stot(1), stot(2), stp, stproj, strep)
+            stp(2) = stot(3)
+            Dim stmax As Double = Math.Max(stp(0), Math.Max(stp(1), stp(2)))
+            Dim stmin As Double = Math.Min(stp(0), Math.Min(stp(1), stp(2)))
+            phimob = (stmax - stmin) * sinphi / (-sinphi * (stmax + stmin) + 2 * co * cosphi + 0.0000001)
             Dim sinphimob As Double
             ' This is the constant-volume friction sine, from Rowe's stress–dilatancy relation
             ' applied to phi and psi.
@@ -619,6 +626,7 @@ finish:
         Else
             pftemp = (p + q + r) / 3
             state = 0
+            gptemp = gp
             Sn(0) = sigtry(0)
             Sn(1) = sigtry(1)
             Sn(2) = sigtry(2)
@@ -697,14 +705,21 @@ finish:
         strp(1) = q
         strp(2) = r
         Dim sinpsiEl, phimob As Double
-        phimob = (stot(indp) - stot(indr)) * sinphi / (-sinphi * (stot(indp) - stot(indr)) + 2 * co * cosphi)
+        Dim stp(2) As Double
+        Dim stproj(2, 1) As Double
+        Dim strep As Boolean
+        spec2D(stot(0), stot(1), stot(2), stp, stproj, strep)
+        stp(2) = stot(3)
+        Dim stmax As Double = Math.Max(stp(0), Math.Max(stp(1), stp(2)))
+        Dim stmin As Double = Math.Min(stp(0), Math.Min(stp(1), stp(2)))
+        phimob = (stmax - stmin) * sinphi / (-sinphi * (stmax + stmin) + 2 * co * cosphi + 0.0000001)
         Dim sinphimob As Double
         sinphimob = (sinphi - sinpsi) / (1 - sinphi * sinpsi)
         sinpsiEl = 0
         If phimob >= sinphimob Then
             sinpsiEl = Math.Max(0, (phimob - sinphimob) / (1 - phimob * sinphimob))
         End If
-        sinpsiEl = sinpsi
+        sinpsiEl = Math.Max(Math.Min(sinpsi, sinpsiEl), Math.Sin(10 / 360 * 2 * Math.PI))
         sinpsiEl = Math.Min(sinpsiEl, sinphi)
         ' The edge is not re-chosen here, so the perturbed results stay on the same edge as the
         ' converged state.
@@ -1460,7 +1475,7 @@ checkyies:
             End If
             ' With Rf = 0.9, 0.9*calcQa(s) equals the Mohr-Coulomb failure deviator 2*(co*cosphi -
             ' s*sinphi)/(1-sinphi).
-            If Not (s - u > calcQa(s) * 0.9) Then GoTo finish
+            If Not (s - u > calcQa(s) * 0.9 Or IsYielded = False And p - r + (p + r) * sinphi - 2 * cosphi * co > tol) Then GoTo finish
         End If
 
 
@@ -1559,6 +1574,7 @@ finish:
             Dim pf As Double = (p + q + r) / 3
             pftemp = pf
             state = 0
+            gptemp = gp
             Sn(0) = eigval(0)
             Sn(1) = eigval(1)
             Sn(2) = eigval(2)
@@ -1713,11 +1729,11 @@ finish:
             b(1, 1) = sy
             evec = b.Evd(Symmetricity.Symmetric).EigenVectors
             eigproj(0, 0) = evec(0, 0) ^ 2
-            eigproj(1, 0) = evec(0, 0) * evec(1, 0)
-            eigproj(2, 0) = evec(0, 1) ^ 2
+            eigproj(1, 0) = evec(1, 0) ^ 2
+            eigproj(2, 0) = evec(0, 0) * evec(1, 0)
             eigproj(0, 1) = evec(0, 1) ^ 2
-            eigproj(1, 1) = evec(0, 1) * evec(1, 1)
-            eigproj(2, 1) = evec(1, 1) ^ 2
+            eigproj(1, 1) = evec(1, 1) ^ 2
+            eigproj(2, 1) = evec(0, 1) * evec(1, 1)
             Exit Sub
         End If
         repeat = False
@@ -1848,7 +1864,14 @@ finish:
             ' ******** inits for stage 0
             'calculaton of beta
             Dim phimob As Double
-            phimob = (stot(indp) - stot(indr)) * sinphi / (-sinphi * (stot(indp) + stot(indr)) + 2 * co * cosphi + 0.0000001)
+            Dim stp(2) As Double
+            Dim stproj(2, 1) As Double
+            Dim strep As Boolean
+            spec2D(stot(0), stot(1), stot(2), stp, stproj, strep)
+            stp(2) = stot(3)
+            Dim stmax As Double = Math.Max(stp(0), Math.Max(stp(1), stp(2)))
+            Dim stmin As Double = Math.Min(stp(0), Math.Min(stp(1), stp(2)))
+            phimob = (stmax - stmin) * sinphi / (-sinphi * (stmax + stmin) + 2 * co * cosphi + 0.0000001)
             Dim sinphimob As Double
             sinphimob = (sinphi - sinpsi) / (1 - sinphi * sinpsi)
             Dim sinpsitemp As Double = Math.Sin(10 / 360 * 2 * Math.PI)
