@@ -582,9 +582,6 @@ nextstep:
                         ' The message only warns; execution continues with a non-finite apex.
                         MsgBox("apex return not possible.")
                     End If
-                    If sinpsi = 0 Then
-                        MsgBox("apex return not possible.")
-                    End If
                     state = 5
                     s = cosphi / sinphi * co
                     t = cosphi / sinphi * co
@@ -1537,9 +1534,6 @@ nextstep:
                     If sinphi = 0 Then
                         MsgBox("apex return not possible.")
                     End If
-                    If sinpsi = 0 Then
-                        MsgBox("apex return not possible.")
-                    End If
                     state = 5
                     s = cosphi / sinphi * co
                     t = cosphi / sinphi * co
@@ -2142,9 +2136,6 @@ nextstep:
                     state = 4
                 Else
                     If sinphi = 0 Then
-                        MsgBox("apex return not possible.")
-                    End If
-                    If sinpsi = 0 Then
                         MsgBox("apex return not possible.")
                     End If
                     state = 5

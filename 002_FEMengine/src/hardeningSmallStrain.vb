@@ -143,10 +143,10 @@ Public Class hardeningSmallStrain
         Me.co = cN
         Me.psi = psiN
         Me.phi = phiN
-        Me.dcap = (3 + sinphi) / (3 - sinphi)
         Me.sinphi = sin(phi)
         Me.cosphi = cos(phi)
         Me.sinpsi = sin(psi)
+        Me.dcap = (3 + sinphi) / (3 - sinphi)
     End Sub
     ''' <summary>
     ''' de is (εxx, εyy, γxy) with engineering shear and εzz = 0; Sn is (σxx, σyy, σxy, σzz). Only
@@ -222,8 +222,13 @@ Public Class hardeningSmallStrain
         ' ii, jj and mm are the slots of the largest, smallest and middle trial stress; s1, s3 and
         ' s2 go back into these slots.
         findPrincCoordinates(ii, jj, mm, s1tr, s2tr, s3tr, sp)
+        strp(0) = s1tr
+        strp(1) = s2tr
+        strp(2) = s3tr
         Dim psim As Double
-        psim = calculateDilatancyAngle(ii, jj)
+        Dim stp(2) As Double
+        spec2D(stot(0), stot(1), stot(2), stp, New Double(2, 1) {}, New Boolean)
+        psim = calculateDilatancyAngle(Max(stp(0), stot(3)), Min(stp(1), stot(3)))
 
         Dim shi As Double
         ' For a G/G0 history of 0.5, G0/Gur = 3 and Eur/E50 = 3, this gives 1.5^2.5 ≈ 2.76.
@@ -247,6 +252,7 @@ Public Class hardeningSmallStrain
 
         Else 'elastic
             Me.state = 0
+            Me.gptemp = Me.gp
             Me.IsYielded = False
         End If
         Dim pn As Double
@@ -642,7 +648,7 @@ Public Class hardeningSmallStrain
 
         findPrincCoordinates(ii, jj, mm, s1tr, s2tr, s3tr, stotr)
         Dim psim As Double
-        psim = calculateDilatancyAngle(ii, jj)
+        psim = calculateDilatancyAngle(stot(ii), stot(jj))
 
         Dim s1 As Double
         Dim s2 As Double
@@ -661,6 +667,7 @@ Public Class hardeningSmallStrain
             Me.IsYielded = True
         Else
             Me.state = 0
+            Me.gptemp = Me.gp
             Me.IsYielded = False
         End If
 
@@ -760,15 +767,16 @@ Public Class hardeningSmallStrain
     End Sub
 
     ''' <summary>
-    ''' Returns Mmob, which the stress methods pass on as sinpsiM. When stot(ii) and stot(jj) are
-    ''' the major and minor principal stress, Mmob = sinφ on the Mohr–Coulomb line and 0 at
-    ''' isotropic stress. The 1e-7 keeps zero stress with c = 0 at 0 instead of 0/0.
+    ''' Returns rrat, the mobilised dilatancy from Mmob and Mmobpsi, which the stress methods pass
+    ''' on as sinpsiM; it is 0 while Mmob is below Mmobpsi. sI and sJ are the major and minor
+    ''' principal stress, so Mmob = sinφ on the Mohr–Coulomb line and 0 at isotropic
+    ''' stress. The 1e-7 keeps zero stress with c = 0 at 0 instead of 0/0.
     ''' </summary>
-    Public Function calculateDilatancyAngle(ByRef ii As Integer, ByRef jj As Integer)
+    Public Function calculateDilatancyAngle(ByVal sI As Double, ByVal sJ As Double)
 
         Dim Mmob As Double
         Dim Mmobpsi As Double
-        Mmob = (stot(ii) - stot(jj)) * sinphi / (-sinphi * (stot(ii) + stot(jj)) + 2 * co * cosphi + 0.0000001)
+        Mmob = (sI - sJ) * sinphi / (-sinphi * (sI + sJ) + 2 * co * cosphi + 0.0000001)
         ' φ = 30° and ψ = 0 give 0.5.
         Mmobpsi = (sinphi - sinpsi) / (1 - sinphi * sinpsi)
 
@@ -792,7 +800,7 @@ Public Class hardeningSmallStrain
             psim = Exp((1 / 15) * Log(Hpsim2))
         End If
 
-        Return Mmob
+        Return rrat
 
     End Function
     ''' <summary>
@@ -1142,6 +1150,7 @@ Public Class hardeningSmallStrain
     ''' </summary>
     Public Sub returnMC(ByVal s1tr As Double, ByVal s2tr As Double, ByVal s3tr As Double, ByRef s1 As Double, ByRef s2 As Double, ByRef s3 As Double, ByRef pntrial As Double)
 
+        Me.gptemp = Me.gp
         'left, right, apex edge return
         Dim alpha As Double = (s1tr - s3tr + (s1tr + s3tr) * sinphi - 2 * cosphi * co)
         Dim betta As Double = 4 * G * (1 + sinphi * sinpsi / 3) + 4 * K * sinphi * sinpsi
@@ -1212,7 +1221,7 @@ Public Class hardeningSmallStrain
         If Me.sinphi = 0 Then
             MsgBox("apex return not possible.")
         End If
-        If Me.sinpsi = 0 Then
+        If unittest And Me.sinpsi = 0 Then
             MsgBox("apex return not possible.")
         End If
         ' At the apex the stresses sit at c·cotφ; dg is the volumetric part, pntrial over K.
@@ -1636,9 +1645,13 @@ Public Class hardeningSmallStrain
         Dim Mmob As Double
         Dim Mmobpsi As Double
 
-        ' This is the same mobilized ratio as in calculateDilatancyAngle, taken from the stot
-        ' committed before this call overwrites it.
-        Mmob = (stot(ii) - stot(jj)) * sinphi / (-sinphi * (stot(ii) + stot(jj)) + 2 * co * cosphi + 0.0000001)
+        ' This is the same mobilized ratio as in calculateDilatancyAngle, taken from the principal
+        ' values of the stot committed before this call overwrites it.
+        Dim stp(2) As Double
+        spec2D(stot(0), stot(1), stot(2), stp, New Double(2, 1) {}, New Boolean)
+        Dim stmax As Double = Max(stp(0), stot(3))
+        Dim stmin As Double = Min(stp(1), stot(3))
+        Mmob = (stmax - stmin) * sinphi / (-sinphi * (stmax + stmin) + 2 * co * cosphi + 0.0000001)
         Mmobpsi = (sinphi - sinpsi) / (1 - sinphi * sinpsi)
 
         ' The floor for the mobilized dilatancy term is sin 10° ≈ 0.1736.
