@@ -152,15 +152,30 @@ Public Class shellMIT3elastic
             B(ii)(5, 15) = -B(ii)(3, 16)
             B(ii)(5, 16) = -B(ii)(4, 15)
 
+            ' Transverse shear rows: dw/dx - θy·N and dw/dy + θx·N at the centroid, where each N is 1/3.
+            B(ii)(6, 2) = B(ii)(0, 0)
+            B(ii)(6, 8) = B(ii)(0, 6)
+            B(ii)(6, 14) = B(ii)(0, 12)
+            B(ii)(6, 4) = -1.0 / 3
+            B(ii)(6, 10) = -1.0 / 3
+            B(ii)(6, 16) = -1.0 / 3
+
+            B(ii)(7, 2) = B(ii)(1, 1)
+            B(ii)(7, 8) = B(ii)(1, 7)
+            B(ii)(7, 14) = B(ii)(1, 13)
+            B(ii)(7, 3) = 1.0 / 3
+            B(ii)(7, 9) = 1.0 / 3
+            B(ii)(7, 15) = 1.0 / 3
+
             B(ii) = B(ii) * move0
             ii += 1
         Loop While ii <= 0
 
         ii = 0
         Do
-            ' J0/2 is the element area. Kstiff accumulates, so calling this method a second time
+            ' |J0|/2 is the element area. Kstiff accumulates, so calling this method a second time
             ' adds a second copy.
-            Kstiff += ((B(ii).TransposeThisAndMultiply(D) * B(ii)) * (J0 / 2))
+            Kstiff += ((B(ii).TransposeThisAndMultiply(D) * B(ii)) * (Math.Abs(J0) / 2))
             ii += 1
         Loop While ii <= 0
 
