@@ -16,14 +16,16 @@ Module sparsematrixOps
         Dim iB As Integer = 0
         Dim j As Integer = 0
         'all vector elements are already sorted, so just do a simple sort
-        If A.nR(0) = B.nR(0) And A.nC(0) = B.nC(0) Then
+        If A.NNZ = 0 AndAlso B.NNZ = 0 Then
+            ' both empty: nothing to merge, the result has no entries
+        ElseIf A.NNZ > 0 AndAlso B.NNZ > 0 AndAlso (A.nR(0) = B.nR(0) And A.nC(0) = B.nC(0)) Then
             Vr(0) = Bcof * B.V(0) + Acof * A.V(0)
             nRr(0) = B.nR(0)
             nCr(0) = B.nC(0)
             iA += 1
             iB += 1
             j += 1
-        ElseIf A.nR(0) + A.nC(0) * A.N < B.nR(0) + B.nC(0) * B.N Then
+        ElseIf B.NNZ = 0 OrElse (A.NNZ > 0 AndAlso A.nR(0) + A.nC(0) * A.N < B.nR(0) + B.nC(0) * B.N) Then
             Vr(0) = Acof * A.V(0)
             nRr(0) = A.nR(0)
             nCr(0) = A.nC(0)
