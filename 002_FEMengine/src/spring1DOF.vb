@@ -39,6 +39,7 @@ Public Class Spring1DOF
     ''' </summary>
     Public Overrides Sub calculateStiffnessForce(ByRef du As DenseMatrix, ByRef Klocal As DenseMatrix, ByRef Fin As DenseMatrix)
         For i As Integer = 0 To 2
+            Utemp(i, 0) = Ui(i, 0) + du(i, 0)
             If plasticity(i) = False Then
                 Fitemp(i, 0) = Fi(i, 0) + K(i) * du(i, 0)
                 Klocal(i, i) = K(i)
@@ -66,6 +67,7 @@ Public Class Spring1DOF
     ''' </summary>
     Public Overrides Sub calculateStiffnessForceElastic(ByRef du As DenseMatrix, ByRef Klocal As DenseMatrix, ByRef Fin As DenseMatrix)
         For i As Integer = 0 To 2
+            Utemp(i, 0) = Ui(i, 0) + du(i, 0)
             If plasticity(i) = False Then
                 Fitemp(i, 0) = Fi(i, 0) + K(i) * du(i, 0)
                 Klocal(i, i) = K(i)
@@ -87,6 +89,7 @@ Public Class Spring1DOF
     Public Overrides Sub calculateForce(ByRef du As DenseMatrix, ByRef Fin As DenseMatrix)
         Dim Klocal As New DenseMatrix(3, 3)
         For i As Integer = 0 To 2
+            Utemp(i, 0) = Ui(i, 0) + du(i, 0)
             If plasticity(i) = False Then
                 Fitemp(i, 0) = Fi(i, 0) + K(i) * du(i, 0)
                 Klocal(i, i) = K(i)
@@ -112,6 +115,7 @@ Public Class Spring1DOF
     End Sub
     Public Overrides Sub update()
         Fi = Fitemp.Clone
+        Ui = Utemp.Clone
     End Sub
     Public Overrides Sub getStress(outputfile, i)
         Dim S As DenseMatrix = Fi
