@@ -14,13 +14,13 @@ Public Class triaxialTest
 
 	Sub ReadTriaxial(urlTriaxial As Object)
 
-		Dim SR As New StreamReader(CStr(urlTriaxial))
+		Using SR As New StreamReader(CStr(urlTriaxial))
 		Dim my_line As String()
 
 		While SR.EndOfStream <> True
 			my_line = SR.ReadLine().Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
-			' Lines with a single token are skipped.
-			If my_line.GetUpperBound(0) = 0 Then
+			' Lines with at most a single token are skipped.
+			If my_line.GetUpperBound(0) <= 0 Then
 			Else
 				If my_line(0) = "VonMisesOpt" Then
 					' The sixth field selects drainage. Only undrained lines read the seventh
@@ -45,7 +45,7 @@ Public Class triaxialTest
 			End If
 		End While
 
-		SR.Dispose()
+		End Using
 
 	End Sub
 
@@ -93,7 +93,7 @@ Public Class triaxialTest
 		eTot = MaterialModel.GetEtot()
 		' Reference strains after confinement; later values are taken relative to them so the
 		' curves start at zero.
-		e0 = eTot(0, 0) + eTot(1, 0) + eTot(3, 0)
+		e0 = eTot(0, 0) + eTot(1, 0) + eTot(2, 0)
 		e1 = eTot(0, 0)
 
 
@@ -108,7 +108,7 @@ Public Class triaxialTest
 		' 200.
 		q.Add(-1 * (S1(0, 0) - S1(1, 0)))
 		eaxial.Add(-1 * (eTot(0, 0) - e1))
-		ev.Add(eTot(0, 0) + eTot(1, 0) + eTot(3, 0) - e0)
+		ev.Add(eTot(0, 0) + eTot(1, 0) + eTot(2, 0) - e0)
 
 	End Sub
 
@@ -123,7 +123,7 @@ Public Class triaxialTest
 		Dim Deltasig As Matrix = New DenseMatrix(6, 1)
 		Dim Deltaeps As New DenseMatrix(6, 1)
 
-		Dim tol As Integer = 1000000
+		Dim tol As Double = 1000000
 
 		While tol > 0.1
 
@@ -157,7 +157,7 @@ Public Class triaxialTest
 		Dim Deltasig As Matrix = New DenseMatrix(6, 1)
 		Dim Deltaeps As New DenseMatrix(6, 1)
 
-		Dim tol As Integer = 1000000
+		Dim tol As Double = 1000000
 
 		Diafora(0, 0) = dea
 		Dim cta As Integer = 0
@@ -207,7 +207,7 @@ Public Class triaxialTest
 
 	Function calcTol(diafora)
 
-		Dim Tol As Integer = 0
+		Dim Tol As Double = 0
 		For i = 0 To diafora.RowCount - 1
 			Tol = Tol + diafora(i, 0) ^ 2
 		Next
