@@ -115,6 +115,7 @@ Public Class cable2D
             Fitemp = Fin.Clone
             ' The force above uses the slack-reduced stiffness, but the matrix returned here is
             ' always the full elastic stiffness.
+            Klocal = New DenseMatrix(4, 4)
             Klocal(0, 0) = kelasti : Klocal(0, 2) = -kelasti
             Klocal(2, 0) = -kelasti : Klocal(2, 2) = kelasti
             Klocal = T.TransposeThisAndMultiply(Klocal.Multiply(T))

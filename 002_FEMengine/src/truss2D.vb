@@ -147,6 +147,7 @@ Public Class truss2D
 
             ' The force above uses the no-tension coefficient. The returned stiffness is always
             ' the full elastic one.
+            Klocal = New DenseMatrix(4, 4)
             Klocal(0, 0) = temp
             Klocal(0, 2) = -temp
             Klocal(2, 0) = -temp
