@@ -282,26 +282,26 @@ Partial Class systematicFEMmodel3D
                         If (soilNodes(i).y = boxYi) Or (soilNodes(i).y = boxYf) Then
                             ' Every node on the bottom face is fixed in all three directions.
                             If soilNodes(i).z = boxZi Then
-                                stageFile.WriteLine(Nodes(i).id & " " & 1 & " " & 1 & " " & 1)
+                                stageFile.WriteLine(soilNodes(i).id & " " & 1 & " " & 1 & " " & 1)
                             Else
-                                stageFile.WriteLine(Nodes(i).id & " " & 1 & " " & 1 & " " & 0)
+                                stageFile.WriteLine(soilNodes(i).id & " " & 1 & " " & 1 & " " & 0)
                             End If
                         Else
                             If soilNodes(i).z = boxZi Then
-                                stageFile.WriteLine(Nodes(i).id & " " & 1 & " " & 1 & " " & 1)
+                                stageFile.WriteLine(soilNodes(i).id & " " & 1 & " " & 1 & " " & 1)
                             Else
-                                stageFile.WriteLine(Nodes(i).id & " " & 1 & " " & 0 & " " & 0)
+                                stageFile.WriteLine(soilNodes(i).id & " " & 1 & " " & 0 & " " & 0)
                             End If
                         End If
                     ElseIf (soilNodes(i).y = boxYi) Or (soilNodes(i).y = boxYf) Then
                         If soilNodes(i).z = boxZi Then
-                            stageFile.WriteLine(Nodes(i).id & " " & 1 & " " & 1 & " " & 1)
+                            stageFile.WriteLine(soilNodes(i).id & " " & 1 & " " & 1 & " " & 1)
                         Else
-                            stageFile.WriteLine(Nodes(i).id & " " & 0 & " " & 1 & " " & 0)
+                            stageFile.WriteLine(soilNodes(i).id & " " & 0 & " " & 1 & " " & 0)
                         End If
                     Else
                         If soilNodes(i).z = boxZi Then
-                            stageFile.WriteLine(Nodes(i).id & " " & 1 & " " & 1 & " " & 1)
+                            stageFile.WriteLine(soilNodes(i).id & " " & 1 & " " & 1 & " " & 1)
                         End If
                     End If
                 End If
