@@ -79,6 +79,9 @@ Public Class FEplaneloadSoil3D
         Me.qz_NC = New FEpressureField3D(nSTmax) {}
         Me.qx_NC = New FEpressureField3D(nSTmax) {}
         Me.qy_NC = New FEpressureField3D(nSTmax) {}
+        Me.qz = New Double(nSTmax) {}
+        Me.qx = New Double(nSTmax) {}
+        Me.qy = New Double(nSTmax) {}
 
         Dim lastinUBbound As Integer = isActive1.GetUpperBound(0)
         Me.isActive = New Boolean(nSTmax) {}
