@@ -51,7 +51,9 @@ Public Class APIGoogle
                     'respondendo o fluxo do site
                     Using str As IO.Stream = response.GetResponseStream()
                         'fazes a imagem da resposta
-                        retImage = New Bitmap(Bitmap.FromStream(str))
+                        Using src As Image = Bitmap.FromStream(str)
+                            retImage = New Bitmap(src)
+                        End Using
                     End Using
                 End Using
             End If
