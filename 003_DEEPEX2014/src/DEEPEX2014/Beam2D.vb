@@ -30,9 +30,9 @@ Public Class Beam2D
         ' Example: nodes at (0,0) and (3,4) give L = 5. Coincident nodes give L = 0, and every
         ' later division by L fails.
         L = Math.Sqrt((nodes(Me.nj).x - nodes(Me.ni).x) ^ 2 + (nodes(Me.nj).y - nodes(Me.ni).y) ^ 2)
-        ' Atan keeps theta within -π/2..π/2, so swapping ni and nj gives the same angle. When dx =
-        ' 0, dy/dx is ±Infinity and theta becomes ±π/2.
-        theta = Math.Atan((nodes(Me.nj).y - nodes(Me.ni).y) / (nodes(Me.nj).x - nodes(Me.ni).x))
+        ' Atan2 keeps the quadrant, so theta lies within -π..π and swapping ni and nj turns it by π. When dx =
+        ' 0, theta becomes ±π/2.
+        theta = Math.Atan2(nodes(Me.nj).y - nodes(Me.ni).y, nodes(Me.nj).x - nodes(Me.ni).x)
     End Sub
     Public Sub inputPointLoad(ByVal x, ByVal P)
         Dim l As New FemPointLoad
@@ -195,8 +195,8 @@ Public Class Beam2D
             ElseIf x >= x1 And x <= x2 Then
 
                 Dim w As Single
-                w = w1 + (w2 - w1) * (x - x1)
-                L(2, 1) = L(2, 1) + w1 * (x - x1)
+                w = w1 + (w2 - w1) * (x - x1) / (x2 - x1)
+                L(2, 1) = L(2, 1) + w1 * (x - x1) + (w - w1) * (x - x1) / 2
                 L(3, 1) = L(3, 1) + w1 * (x - x1) * (x - x1) / 2 + (w - w1) * (x - x1) / 2 * (x - x1) / 3
 
 
@@ -206,7 +206,7 @@ Public Class Beam2D
                 ' x2 = 2, w1 = 1, w2 = 3 gives 2 + 2 = 4.
                 L(2, 1) = L(2, 1) + w1 * (x2 - x1) + (w2 - w1) * (x2 - x1) / 2
                 L(3, 1) = L(3, 1) + w1 * (x2 - x1) * ((x2 - x1) / 2 + (x - x2)) + _
-                          (w2 - w1) * (x2 - x1) / 2 * ((x - x1) / 3 + (x - x2))
+                          (w2 - w1) * (x2 - x1) / 2 * ((x2 - x1) / 3 + (x - x2))
 
             End If
         Next
@@ -246,8 +246,8 @@ Public Class Beam2D
             ElseIf x >= x1 And x <= x2 Then
 
                 Dim w As Single
-                w = w1 + (w2 - w1) * (x - x1)
-                L(2, 1) = L(2, 1) + w1 * (x - x1)
+                w = w1 + (w2 - w1) * (x - x1) / (x2 - x1)
+                L(2, 1) = L(2, 1) + w1 * (x - x1) + (w - w1) * (x - x1) / 2
                 L(3, 1) = L(3, 1) + w1 * (x - x1) * (x - x1) / 2 + (w - w1) * (x - x1) / 2 * (x - x1) / 3
 
 
@@ -255,7 +255,7 @@ Public Class Beam2D
 
                 L(2, 1) = L(2, 1) + w1 * (x2 - x1) + (w2 - w1) * (x2 - x1) / 2
                 L(3, 1) = L(3, 1) + w1 * (x2 - x1) * ((x2 - x1) / 2 + (x - x2)) + _
-                          (w2 - w1) * (x2 - x1) / 2 * ((x - x1) / 3 + (x - x2))
+                          (w2 - w1) * (x2 - x1) / 2 * ((x2 - x1) / 3 + (x - x2))
 
             End If
         Next
@@ -292,13 +292,13 @@ Public Class Beam2D
             For jj = 1 To 6
                 Dim iig As Integer
                 Dim jjg As Integer
-                If ii < 3 Then
+                If ii <= 3 Then
                     iig = ni * 3 + ii
                 Else
                     iig = nj * 3 + ii - 3
                 End If
 
-                If jj < 3 Then
+                If jj <= 3 Then
                     jjg = ni * 3 + jj
                 Else
                     jjg = nj * 3 + jj - 3
@@ -355,7 +355,7 @@ Public Class Beam2D
         End If
         Dim is1 As Integer
         For i = 1 To 6
-            If i > 3 Then
+            If i <= 3 Then
                 is1 = (ni * 3 + i)
             Else
                 is1 = (nj * 3 + i - 3)

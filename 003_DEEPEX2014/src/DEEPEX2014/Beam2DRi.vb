@@ -295,13 +295,13 @@ Public Class Beam2DRi
         For rowM = 1 To 6
             For columnM = 1 To 6
 
-                If rowM < 3 Then
+                If rowM <= 3 Then
                     row = ni * 3 + rowM
                 Else
                     row = nj * 3 + rowM - 3
                 End If
 
-                If columnM < 3 Then
+                If columnM <= 3 Then
                     column = ni * 3 + columnM
                 Else
                     column = nj * 3 + columnM - 3
