@@ -118,8 +118,7 @@ Public Class Beam2D
         outputfile.WriteLine("Beam2D  " & nifem + 1 & " " & nj + 1 & " " & E & " " & A & " " & Iy)
     End Sub
     ''' <summary>
-    ''' This repeats the load summation of GlobalForce and also adds into Po. Each call adds again,
-    ''' and clearLoads does not reset Po.
+    ''' This repeats the load summation of GlobalForce and sets Po from it.
     ''' </summary>
     Sub recordLoads(ByRef outputfile)
         Dim Q(6, 1), PQ(6, 1) As Single
@@ -142,6 +141,7 @@ Public Class Beam2D
 
         Next
 
+        Array.Clear(Po, 0, Po.Length)
         Po(2, 1) = Po(2, 1) - Q(2, 1)
         Po(3, 1) = Po(3, 1) - Q(3, 1)
         ' Subtracting -Q adds it at the j end, which matches the sign used for Pn(5) and Pn(6).
@@ -343,6 +343,7 @@ Public Class Beam2D
             MsgBox("Error NAN in global force beam analysis ", , MyProgName & ": Analysis error")
         End If
 
+        Array.Clear(Po, 0, Po.Length)
         Po(2, 1) = Po(2, 1) - Q(2, 1)
         Po(3, 1) = Po(3, 1) - Q(3, 1)
         Po(5, 1) = Po(5, 1) - -Q(5, 1)

@@ -31,9 +31,9 @@ Public Class Beam2DRi
         Me.Iy = I
         Me.nifem = nifem - 1
         L = Math.Sqrt((nodes(Me.nj).x - nodes(Me.ni).x) ^ 2 + (nodes(Me.nj).y - nodes(Me.ni).y) ^ 2)
-        ' Atan returns angles only between -90 and 90 degrees, so swapping ni and nj gives the
-        ' same theta.
-        theta = Math.Atan((nodes(Me.nj).y - nodes(Me.ni).y) / (nodes(Me.nj).x - nodes(Me.ni).x))
+        ' Atan2 returns the full angle from ni to nj, so swapping ni and nj turns theta by 180
+        ' degrees.
+        theta = Math.Atan2(nodes(Me.nj).y - nodes(Me.ni).y, nodes(Me.nj).x - nodes(Me.ni).x)
     End Sub
 
     Public Sub inputPointLoad(x, P)
@@ -120,6 +120,7 @@ Public Class Beam2DRi
             End If
         Next
         ' This is the same accumulation into Po as in GlobalForce.
+        Array.Clear(Po, 0, Po.Length)
         Po(2, 1) = Po(2, 1) - Pglobal(2, 1)
         Po(3, 1) = Po(3, 1) - Pglobal(3, 1)
         Po(5, 1) = Po(5, 1) - -Pglobal(5, 1)
@@ -174,16 +175,16 @@ Public Class Beam2DRi
 
                 ElseIf x >= x1 And x <= x2 Then
                     Dim tempw2 As Single
-                    tempw2 = w1 + (w2 - w1) * (x - x1)
+                    tempw2 = w1 + (w2 - w1) * (x - x1) / (x2 - x1)
 
-                    NQM(2, 1) = NQM(2, 1) + w1 * (x - x1)
+                    NQM(2, 1) = NQM(2, 1) + w1 * (x - x1) + (tempw2 - w1) * (x - x1) / 2
 
                     NQM(3, 1) = NQM(3, 1) + w1 * (x - x1) * (x - x1) / 2 + (tempw2 - w1) * (x - x1) / 2 * (x - x1) / 3
                 ElseIf x > x2 Then
                     ' Past x2 the whole load acts, so the shear gains (w1+w2)/2·(x2-x1). For
                     ' example, w1=0 and w2=4 over 2 m adds 4.
                     NQM(2, 1) = NQM(2, 1) + w1 * (x2 - x1) + (w2 - w1) * (x2 - x1) / 2
-                    NQM(3, 1) = NQM(3, 1) + w1 * (x2 - x1) * ((x2 - x1) / 2 + (x - x2)) + (w2 - w1) * (x2 - x1) / 2 * ((x - x1) / 3 + (x - x2))
+                    NQM(3, 1) = NQM(3, 1) + w1 * (x2 - x1) * ((x2 - x1) / 2 + (x - x2)) + (w2 - w1) * (x2 - x1) / 2 * ((x2 - x1) / 3 + (x - x2))
                 End If
 
 
@@ -229,14 +230,14 @@ Public Class Beam2DRi
 
                 ElseIf x >= x1 And x <= x2 Then
                     Dim tempw2 As Single
-                    tempw2 = w1 + (w2 - w1) * (x - x1)
+                    tempw2 = w1 + (w2 - w1) * (x - x1) / (x2 - x1)
 
-                    NQM(2, 1) = NQM(2, 1) + w1 * (x - x1)
+                    NQM(2, 1) = NQM(2, 1) + w1 * (x - x1) + (tempw2 - w1) * (x - x1) / 2
 
                     NQM(3, 1) = NQM(3, 1) + w1 * (x - x1) * (x - x1) / 2 + (tempw2 - w1) * (x - x1) / 2 * (x - x1) / 3
                 ElseIf x > x2 Then
                     NQM(2, 1) = NQM(2, 1) + w1 * (x2 - x1) + (w2 - w1) * (x2 - x1) / 2
-                    NQM(3, 1) = NQM(3, 1) + w1 * (x2 - x1) * ((x2 - x1) / 2 + (x - x2)) + (w2 - w1) * (x2 - x1) / 2 * ((x - x1) / 3 + (x - x2))
+                    NQM(3, 1) = NQM(3, 1) + w1 * (x2 - x1) * ((x2 - x1) / 2 + (x - x2)) + (w2 - w1) * (x2 - x1) / 2 * ((x2 - x1) / 3 + (x - x2))
                 End If
 
 
@@ -339,6 +340,7 @@ Public Class Beam2DRi
         Next
 
         'Po is in local coordinate system
+        Array.Clear(Po, 0, Po.Length)
         Po(2, 1) = Po(2, 1) - Pglobal(2, 1)
         Po(3, 1) = Po(3, 1) - Pglobal(3, 1)
         Po(5, 1) = Po(5, 1) - -Pglobal(5, 1)
@@ -351,7 +353,7 @@ Public Class Beam2DRi
         End If
 
         For rowM = 1 To 3 * 2
-            If rowM > 3 Then
+            If rowM <= 3 Then
                 r = ni * 3 + rowM
             Else
                 r = nj * 3 + rowM - 3
@@ -444,11 +446,11 @@ Public Class Beam2DRi
         Dim distA As Single = X
         Dim distB As Single = L - distA
         Dim Feq(6, 1) As Single
-        ' The two shears always sum to -P. Example: X=L/2 gives Feq(2)=-11P/16, Feq(5)=-5P/16 and
-        ' Feq(6)=3PL/16. X=0 sends all of P to i and X=L all of it to j, both with zero moment.
-        Feq(2, 1) = -1 * P * distB / L / 2 * (3 - distB ^ 2 / L ^ 2)
-        Feq(5, 1) = -1 * P / 2 * (2 - 3 * distB / L + distB ^ 3 / L ^ 3)
-        Feq(6, 1) = P * distB / 2 * (1 - distB ^ 2 / L ^ 2)
+        ' The two shears always sum to -P. Example: X=L/2 gives Feq(2)=-5P/16, Feq(5)=-11P/16 and
+        ' Feq(6)=-3PL/16. X=0 sends all of P to i and X=L all of it to j, both with zero moment.
+        Feq(2, 1) = -1 * P / 2 * distB ^ 2 / L ^ 2 * (3 - distB / L)
+        Feq(5, 1) = -1 * P * distA / L / 2 * (3 - distA ^ 2 / L ^ 2)
+        Feq(6, 1) = -1 * P * distA / 2 * (1 - distA ^ 2 / L ^ 2)
         Return Feq
     End Function
 
