@@ -172,7 +172,7 @@ GoToNextY:
         Dim Length As Double = (GridMaxValue - GridMinValue) / NumberOfSquares
         Dim GridValues As New List(Of Double)
         For i As Integer = 0 To NumberOfSquares
-            GridValues.Add(GridMinValue + Length * i)
+            GridValues.Add(If(i = NumberOfSquares, GridMaxValue, GridMinValue + Length * i))
         Next
         Return GridValues
     End Function
