@@ -61,7 +61,8 @@ Friend Class CADWindowGenericTunnel
         'Make a buffered graphic context and allocate a buffer
         Dim bufferedGraphicsContext As BufferedGraphicsContext = BufferedGraphicsManager.Current
         ' Drawing goes to an off-screen buffer and is rendered in one step, which avoids flicker.
-        Dim bufferedGraphics As BufferedGraphics = bufferedGraphicsContext.Allocate(illustration.CreateGraphics(), illustration.DisplayRectangle)
+        Dim controlGraphics As Graphics = illustration.CreateGraphics()
+        Dim bufferedGraphics As BufferedGraphics = bufferedGraphicsContext.Allocate(controlGraphics, illustration.DisplayRectangle)
 
         'Clear buffered background before drawing.
         bufferedGraphics.Graphics.Clear(illustration.BackColor)
@@ -81,6 +82,8 @@ Friend Class CADWindowGenericTunnel
         drawPolygons(illustration, bufferedGraphics)
         'Writes to output
         bufferedGraphics.Render(graphics)
+        bufferedGraphics.Dispose()
+        controlGraphics.Dispose()
     End Sub
     Public Sub imagesee()
         If DrawImportedImage = False Then
@@ -168,6 +171,7 @@ Friend Class CADWindowGenericTunnel
                     Exit Do
                 End If
             Loop
+            mypen.Dispose()
         End If
         'X
         drawline(mybuffer, Pens.SteelBlue, width / 2, height / 2, 0, 0, 0, 0 + 40 / (scale))
@@ -185,6 +189,7 @@ Friend Class CADWindowGenericTunnel
         Dim width = window.Width, height = window.Height
         Dim mypen As New Pen(Color.Black)
         If extline.isHighlighted = True Then
+            mypen.Dispose()
             mypen = New Pen(Color.DarkRed)
         End If
 
@@ -215,6 +220,7 @@ Friend Class CADWindowGenericTunnel
             End If
 
         Next
+        mypen.Dispose()
 
 
     End Sub
@@ -224,6 +230,7 @@ Friend Class CADWindowGenericTunnel
 
             Dim mypen As New Pen(Color.Gray)
             If intlines(j).isHighlighted = True Then
+                mypen.Dispose()
                 mypen = New Pen(Color.DarkRed)
             End If
 
@@ -246,6 +253,7 @@ Friend Class CADWindowGenericTunnel
                     drawFillCircle(mybuffer, Brushes.Gray, mypen, width / 2, height / 2, 4 / (scale), intlines(j).pointlist(i + 1).x, intlines(j).pointlist(i + 1).y)
                 End If
             Next
+            mypen.Dispose()
         Next
 
     End Sub
