@@ -31,7 +31,8 @@ Public Class CADwindowTunnel
         Dim currentContext = BufferedGraphicsManager.Current
         ' Everything is painted into this buffer and rendered once at the end, so the target never
         ' shows a half-drawn frame.
-        Dim bufferedGraphics = currentContext.Allocate(illustration.CreateGraphics(), illustration.DisplayRectangle)
+        Dim windowGraphics = illustration.CreateGraphics()
+        Dim bufferedGraphics = currentContext.Allocate(windowGraphics, illustration.DisplayRectangle)
 
 
         'Draw everything into the buffer      
@@ -88,6 +89,8 @@ Public Class CADwindowTunnel
 
         'Render buffer to the Graphics context
         bufferedGraphics.Render(graphics)
+        bufferedGraphics.Dispose()
+        windowGraphics.Dispose()
 
 
     End Sub
@@ -149,6 +152,7 @@ Public Class CADwindowTunnel
         ' The replacement pen is solid, so the selected segment loses the dash as well as changing
         ' colour and width.
         If isselected Then
+            pen.Dispose()
             pen = New Pen(Color.Red)
             pen.Width = 4
         End If
@@ -163,6 +167,7 @@ Public Class CADwindowTunnel
         ' least one node.
         drawFillCircle(mybuffer, Brushes.Black, pen, midheight / 2, midwidth / 2, 4 / scale, nodes(0).x, nodes(0).y)
         drawFillCircle(mybuffer, Brushes.Black, pen, midheight / 2, midwidth / 2, 4 / scale, nodes(nodes.count - 1).x, nodes(nodes.count - 1).y)
+        pen.Dispose()
 
     End Sub
     Friend Sub drawLining(ByRef actualseg As MeshPolySegment, ByRef lining As segmentLining, ByRef window As PictureBox, ByRef mybuffer As BufferedGraphics)
@@ -180,6 +185,7 @@ Public Class CADwindowTunnel
         ' Half the lining thickness is passed as the offset, so the band is centred on the segment
         ' outline.
         drawLineDepth(mybuffer, pen, midheight / 2, midwidth / 2, x, y, lining.thickness / 2)
+        pen.Dispose()
 
     End Sub
 
@@ -190,24 +196,27 @@ Public Class CADwindowTunnel
         ' With dist at or below zero the line starts from the smaller screen x, otherwise from the
         ' larger one, and is then shifted by scale * dist pixels.
         If dist <= 0 Then
-            beforedrawingfirstx = Math.Min(midwidth + scale * x1, midwidth + scale * x2) + scale * dist
+            beforedrawingfirstx = Math.Min(midwidth + scale * (x1 - xc), midwidth + scale * (x2 - xc)) + scale * dist
         Else
-            beforedrawingfirstx = Math.Max(midwidth + scale * x1, midwidth + scale * x2) + scale * dist
+            beforedrawingfirstx = Math.Max(midwidth + scale * (x1 - xc), midwidth + scale * (x2 - xc)) + scale * dist
         End If
         Dim firstaxisvert As Integer = beforedrawingfirstx
-        Dim firstaxishoriz As Integer = midheight - scale * y1
-        Dim secondaxishoriz As Integer = midheight - scale * y2
+        Dim firstaxishoriz As Integer = midheight - scale * (y1 - yc)
+        Dim secondaxishoriz As Integer = midheight - scale * (y2 - yc)
         mybuffer.Graphics.DrawLine(mypen, beforedrawingfirstx, firstaxishoriz, firstaxisvert, secondaxishoriz)
         ' theight * scale is 6 pixels, so the tick marks are 12 pixels long at any zoom.
         mybuffer.Graphics.DrawLine(mypen, Convert.ToInt32(beforedrawingfirstx - theight * scale), firstaxishoriz, Convert.ToInt32(beforedrawingfirstx + theight * scale), firstaxishoriz)
         mybuffer.Graphics.DrawLine(mypen, Convert.ToInt32(firstaxisvert - theight * scale), secondaxishoriz, Convert.ToInt32(firstaxisvert + theight * scale), secondaxishoriz)
-        Dim rectsize As SizeF = mybuffer.Graphics.MeasureString(value, New Font("Arial", 10))
+        Dim labelFont As New Font("Arial", 10)
+        Dim rectsize As SizeF = mybuffer.Graphics.MeasureString(value, labelFont)
         Dim rect As New RectangleF(beforedrawingfirstx - rectsize.Width / 2, (firstaxishoriz + secondaxishoriz) / 2 - rectsize.Height / 2, rectsize.Width, rectsize.Height)
         ' The label box is filled with the background colour first to blank out the dimension line
         ' behind the text.
         Dim solidBrush As New SolidBrush(backgroundcolor)
         mybuffer.Graphics.FillRectangle(solidBrush, rect)
-        mybuffer.Graphics.DrawString(value, New Font("Arial", 10), Brushes.Black, beforedrawingfirstx - rectsize.Width / 2, (firstaxishoriz + secondaxishoriz) / 2 - rectsize.Height / 2)
+        mybuffer.Graphics.DrawString(value, labelFont, Brushes.Black, beforedrawingfirstx - rectsize.Width / 2, (firstaxishoriz + secondaxishoriz) / 2 - rectsize.Height / 2)
+        solidBrush.Dispose()
+        labelFont.Dispose()
 
     End Sub
 
@@ -216,23 +225,26 @@ Public Class CADwindowTunnel
         Dim theight As Double = 6 / scale
         Dim beforedrawingsecondy As Integer
         If dist <= 0 Then
-            beforedrawingsecondy = Math.Min(midheight - scale * y1, midheight - scale * y2) - scale * dist
+            beforedrawingsecondy = Math.Min(midheight - scale * (y1 - yc), midheight - scale * (y2 - yc)) - scale * dist
         Else
-            beforedrawingsecondy = Math.Max(midheight - scale * y1, midheight - scale * y2) - scale * dist
+            beforedrawingsecondy = Math.Max(midheight - scale * (y1 - yc), midheight - scale * (y2 - yc)) - scale * dist
         End If
 
         Dim secondaxishoriz As Integer = beforedrawingsecondy
-        Dim firstaxisvert As Integer = midwidth + scale * x1
-        Dim secondaxisvert As Integer = midwidth + scale * x2
+        Dim firstaxisvert As Integer = midwidth + scale * (x1 - xc)
+        Dim secondaxisvert As Integer = midwidth + scale * (x2 - xc)
 
         mybuffer.Graphics.DrawLine(mypen, firstaxisvert, beforedrawingsecondy, secondaxisvert, secondaxishoriz)
         mybuffer.Graphics.DrawLine(mypen, firstaxisvert, Convert.ToInt32(beforedrawingsecondy - theight * scale), firstaxisvert, Convert.ToInt32(beforedrawingsecondy + theight * scale))
         mybuffer.Graphics.DrawLine(mypen, secondaxisvert, Convert.ToInt32(secondaxishoriz - theight * scale), secondaxisvert, Convert.ToInt32(secondaxishoriz + theight * scale))
-        Dim rectsize As SizeF = mybuffer.Graphics.MeasureString(value, New Font("Arial", 10))
+        Dim labelFont As New Font("Arial", 10)
+        Dim rectsize As SizeF = mybuffer.Graphics.MeasureString(value, labelFont)
         Dim rect As New RectangleF((firstaxisvert + secondaxisvert) / 2 - rectsize.Width / 2, beforedrawingsecondy - rectsize.Height / 2, rectsize.Width, rectsize.Height)
         Dim solidBrush As New SolidBrush(backgroundcolor)
         mybuffer.Graphics.FillRectangle(solidBrush, rect)
-        mybuffer.Graphics.DrawString(value, New Font("Arial", 10), Brushes.Black, (firstaxisvert + secondaxisvert) / 2 - rectsize.Width / 2, beforedrawingsecondy - rectsize.Height / 2)
+        mybuffer.Graphics.DrawString(value, labelFont, Brushes.Black, (firstaxisvert + secondaxisvert) / 2 - rectsize.Width / 2, beforedrawingsecondy - rectsize.Height / 2)
+        solidBrush.Dispose()
+        labelFont.Dispose()
 
     End Sub
     ''' <summary>
