@@ -59,15 +59,14 @@ Partial Class CTRL_3DWallItemNew
         InitializePictureBoxesEventHandlers()
         ' The entity database reference is set before any rendering that reads from it.
         DeepExLink.DeepExEntity.dbRef = dxWrapper.internalProject.GlobalProjectDB
+        ' This defaults to the last stage of the current model.
+        SelectedStage = dxWrapper.internalProject.CurrentModel.MaxStageIndex
         InitializeProjectPlan(dxWrapper, True, True)
         InitializeSectionView(dxWrapper, True, True)
         InitializeSideView(dxWrapper, True, True)
         UpdateFormFromProject()
         CHK_HideUnreinforcedPiles.Checked = DXF_ELEV_DRAW_OPT.SECANT_HideUnreinforced
         CHK_SecantoHideConrete.Checked = DXF_ELEV_DRAW_OPT.SECANT_HideExternalConc
-
-        ' This defaults to the last stage of the current model.
-        SelectedStage = dxWrapper.internalProject.CurrentModel.MaxStageIndex
 
         Me.ToggleButtonDebug.Visible = True
         If GetVals = True Then

@@ -111,6 +111,7 @@ Partial Public Class FRM_3DWallItem
 
         ' Shared reference, assigned before any of the three views is built.
         DeepExLink.DeepExEntity.dbRef = dxWrapper.internalProject.GlobalProjectDB
+        SelectedStage = dxWrapper.internalProject.CurrentModel.MaxStageIndex
         InitializeProjectPlan(dxWrapper, True, True)
         InitializeSectionView(dxWrapper, True, True)
         InitializeSideView(dxWrapper, True, True)
@@ -120,7 +121,6 @@ Partial Public Class FRM_3DWallItem
         CHK_HideUnreinforcedPiles.Checked = DXF_ELEV_DRAW_OPT.SECANT_HideUnreinforced
         CHK_SecantoHideConrete.Checked = DXF_ELEV_DRAW_OPT.SECANT_HideExternalConc
 
-        SelectedStage = dxWrapper.internalProject.CurrentModel.MaxStageIndex
         GroupBoxDebug.Visible = True
         ' Modal. This constructor returns only after the window is closed.
         Me.ShowDialog()
