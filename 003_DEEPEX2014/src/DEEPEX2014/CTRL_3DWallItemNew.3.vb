@@ -44,9 +44,12 @@ Partial Public Class CTRL_3DWallItemNew
             SelectedPerimeterIndex = dxWrapper.internalProject.CurrentModel.GetWallPerimeterIndexByTag(perimeter.Tag)
         Else
             ''couldn't find one, use the first perimeter 
+            If dxWrapper.internalProject.CurrentModel.WallPerimeterList.Count = 0 Then
+                ComboBoxSegments.Items.Clear()
+                sw_PerimetersAlreadyUpdating = False
+                Return
+            End If
             SelectedPerimeterIndex = 0
-            ' This fallback needs at least one perimeter in WallPerimeterList, because index 0 is
-            ' read directly.
             perimeter = dxWrapper.internalProject.CurrentModel.WallPerimeterList(0)
         End If
 

@@ -401,9 +401,13 @@ Partial Public Class FRM_3DWallItem
         If Not containingPerimeter Is Nothing Then
             SelectedPerimeterIndex = dxWrapper.internalProject.CurrentModel.GetWallPerimeterIndexByTag(containingPerimeter.Tag)
         Else
+            If dxWrapper.internalProject.CurrentModel.WallPerimeterList.Count = 0 Then
+                ComboBoxSegments.Items.Clear()
+                sw_PerimetersAlreadyUpdating = False
+                Return
+            End If
             SelectedPerimeterIndex = 0
-            ' Falls back to the first perimeter when no perimeter holds the tag. This requires the
-            ' model to have at least one perimeter.
+            ' Falls back to the first perimeter when no perimeter holds the tag.
             containingPerimeter = dxWrapper.internalProject.CurrentModel.WallPerimeterList(0)
         End If
 
