@@ -147,7 +147,7 @@ Partial Public Class CTRL_3DWallItemNew
         If seg IsNot Nothing Then
             seg.UpdatePositions()
         End If
-        UpdateSegment(seg)
+        If seg IsNot Nothing Then UpdateSegment(seg)
 
     End Sub
     ''' <summary>
@@ -156,7 +156,7 @@ Partial Public Class CTRL_3DWallItemNew
     ''' </summary>
     Private Sub UpdateItemValuesFromForm(ByRef item As WallItemDx)
         Dim WallSectionReferencePoint As Vertex = item.GetWallSection.GetReferencePoint()
-        item.Transform.Position.x = Val(TextBoxItemX.Text) + WallSectionReferencePoint.x
+        item.Transform.Position.x = Val(TextBoxItemX.Text) - WallSectionReferencePoint.x
         item.Transform.Position.y = Val(TextBoxItemY.Text)
         item.Transform.Position.z = Val(TextBoxItemZ.Text)
 
@@ -208,10 +208,9 @@ Partial Public Class CTRL_3DWallItemNew
 
         TextBoxSelectedItem.Text = item.Tag
         TextBoxItemName.Text = item.Name
-        UpdateRelativeBox(item)
-
         CheckBoxAlternateUpdate.Checked = item.isAlternate
         ComboBoxRelativeTo.SelectedIndex = item.isRelativeTo
+        UpdateRelativeBox(item)
 
     End Sub
 
@@ -315,7 +314,7 @@ Partial Public Class CTRL_3DWallItemNew
         ' A property passed ByRef is copied back after the call, so this actually rewrites the
         ' check box text.
         IndicateStringAsChanged(CheckBoxUseSingleSection.Text, False)
-        UpdateSegment(seg)
+        If seg IsNot Nothing Then UpdateSegment(seg)
     End Sub
     Private Sub UpdatePrefixes(seg As WallSegmentDx)
 

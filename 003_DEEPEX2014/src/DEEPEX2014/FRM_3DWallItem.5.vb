@@ -68,15 +68,15 @@ Partial Public Class FRM_3DWallItem
         Dim seg As WallSegmentDx = GetSelectedSegment()
         If seg Is Nothing = False Then
             seg.UpdatePositions()
+            UpdateSegment(seg)
         End If
-        UpdateSegment(seg)
     End Sub
 
 
     Private Sub UpdateItemValuesFromForm(ByRef item As WallItemDx)
         Dim refPt As Vertex = item.GetWallSection.GetReferencePoint
 
-        item.Transform.Position.x = Val(Me.TextBoxItemX.Text) + refPt.x
+        item.Transform.Position.x = Val(Me.TextBoxItemX.Text) - refPt.x
         item.Transform.Position.y = Val(Me.TextBoxItemY.Text)
         item.Transform.Position.z = Val(Me.TextBoxItemZ.Text)
 
@@ -250,7 +250,7 @@ Partial Public Class FRM_3DWallItem
         End If
 
         IndicateStringAsChanged(Me.CheckBoxUseSingleSection.Text, False)
-        Me.UpdateSegment(seg)
+        If seg Is Nothing = False Then Me.UpdateSegment(seg)
 
 
     End Sub
