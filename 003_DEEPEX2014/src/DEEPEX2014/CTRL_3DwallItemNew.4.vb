@@ -272,6 +272,7 @@ Partial Public Class CTRL_3DWallItemNew
         If Me.CHK_ContinueNumbering.Checked Then
             WsList = wallPer.WallSegments
         Else
+            If GetSelectedSegment() Is Nothing Then Return
             WsList = New List(Of WallSegmentDx) From {GetSelectedSegment()}
         End If
 
@@ -354,6 +355,7 @@ Partial Public Class CTRL_3DWallItemNew
             End If
         End If
         Dim ws = GetSelectedSegment()
+        If ws Is Nothing Then Return
         UpdatePrefixes(ws)
         Dim activeWallSection = GetSelectedSectionTag()
 
@@ -599,10 +601,10 @@ Partial Public Class CTRL_3DWallItemNew
             Me.ComboBoxSegments.Items.Add(ws.Name)
         Next
         If wPer.WallSegments.Count > 0 Then
+            ' Setting the index raises ComboBoxSegments_SelectedIndexChanged, which selects the first
+            ' segment.
+            Me.ComboBoxSegments.SelectedIndex = 0
         End If
-        ' Setting the index raises ComboBoxSegments_SelectedIndexChanged, which selects the first
-        ' segment.
-        Me.ComboBoxSegments.SelectedIndex = 0
 
     End Sub
 

@@ -289,6 +289,7 @@ Partial Public Class FRM_3DWallItem
         If CHK_ContinueNumbering.Checked Then
             segmentsToModify = selectedPerimeter.WallSegments
         Else
+            If Me.GetSelectedSegment() Is Nothing Then Exit Sub
             segmentsToModify = New List(Of WallSegmentDx) From {
                 Me.GetSelectedSegment
             }
@@ -392,6 +393,7 @@ Partial Public Class FRM_3DWallItem
         End If
 
         Dim selectedSegment As WallSegmentDx = GetSelectedSegment()
+        If selectedSegment Is Nothing Then Exit Sub
 
         UpdatePrefixes(selectedSegment)
         Dim selectedSectionTag As String = GetSelectedSectionTag()
