@@ -406,7 +406,7 @@ Friend Class accessory
     Friend Sub draw(ByVal surf As Graphics, ByVal state As calnotoCad.baseclassDrawingUI)
         'Request the pointer location in world coordinates
         Dim vertNow As New sVertexType(state.pointer.X, state.pointer.Y, 0)
-        Dim dashpen As New System.Drawing.Pen(Brushes.DarkCyan, 0)
+        Using dashpen As New System.Drawing.Pen(Brushes.DarkCyan, 0)
         dashpen.DashStyle = System.Drawing.Drawing2D.DashStyle.Custom
         ' Dash lengths are divided by the view scale so the dashes stay about the same size on
         ' screen at any zoom.
@@ -500,6 +500,7 @@ Friend Class accessory
 
 
         End Select
+        End Using
 
     End Sub
 
