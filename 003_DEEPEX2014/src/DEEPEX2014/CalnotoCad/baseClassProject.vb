@@ -137,6 +137,7 @@ Public MustInherit Class baseClassProject
             End Try
         End If
         flag.drawOverlays = curOverlayState
+        surf.Dispose()
         Return tmpBitmap
     End Function
     Friend Function exportViewportAsBitmap(fname As String, vport As sViewport, pixelWidth As Integer, pixelHeight As Integer) As Boolean
@@ -150,6 +151,7 @@ Public MustInherit Class baseClassProject
             Case ".png"
                 tmpBitmap.Save(fname, Imaging.ImageFormat.Png)
         End Select
+        tmpBitmap.Dispose()
         Return True
     End Function
     ''' <summary>
