@@ -51,10 +51,12 @@ Public Class sPointerType
                 ' The paint transform does not flip Y, so drawing coordinates are drawn at -Y.
                 surf.DrawLine(wpen, New PointF(X - wsize, -Y), New PointF(X + wsize, -Y))
                 surf.DrawLine(wpen, New PointF(X, -Y - wsize), New PointF(X, -Y + wsize))
+                wpen.Dispose()
             Case sPointerWidget.PICKBOX
                 Dim wpen As New Pen(Brushes.Cyan, 1 / transform.scale)
                 Dim wsize As Double = 17 / transform.scale
                 surf.DrawRectangles(wpen, {New RectangleF(X - wsize / 2, -Y - wsize / 2, wsize, wsize)})
+                wpen.Dispose()
         End Select
         If Me.snapped Then
             Dim wpen, wpen0, wpen1 As Pen
@@ -69,6 +71,7 @@ Public Class sPointerType
                         surf.DrawRectangles(wpen, {New RectangleF(snapX - wsize / 2, -snapY - wsize / 2, wsize, wsize)})
                     Catch ex As Exception
                     End Try
+                    wpen.Dispose()
                 Case sSnapType.POINT
                     wpen = New Pen(Brushes.Blue, 2 / transform.scale)
                     wsize = 5 / transform.scale
@@ -76,6 +79,7 @@ Public Class sPointerType
                         surf.DrawEllipse(wpen, New RectangleF(snapX - wsize, -snapY - wsize, 2 * wsize, 2 * wsize))
                     Catch ex As Exception
                     End Try
+                    wpen.Dispose()
                 Case sSnapType.INCLINOMETER
                     wpen = New Pen(Brushes.Blue, 2 / transform.scale)
                     wsize = 15 / transform.scale
@@ -86,6 +90,7 @@ Public Class sPointerType
                         surf.DrawEllipse(wpen, New RectangleF(snapX - 2.5, -snapY - 2.5, 5, 5))
                     Catch ex As Exception
                     End Try
+                    wpen.Dispose()
             End Select
         End If
     End Sub
@@ -128,6 +133,7 @@ Public MustInherit Class baseclassDrawingUI
         g.Scale(draw_transform.scale, draw_transform.scale, MatrixOrder.Append)
         g.Translate(draw_transform.dx, draw_transform.dy, MatrixOrder.Append)
         e.Graphics.Transform = g
+        g.Dispose()
         ' paintevent
         parentProject.draw(e.Graphics)
         drawing_ExtraPaint(e.Graphics)
@@ -365,8 +371,8 @@ Public MustInherit Class baseclassDrawingUI
         End If
         ' Half the spare room, in drawing units, centres the extent. In the example: correct_x
         ' (400-400)/2 = 0 and correct_y (300-100)/2 = 100.
-        correct_x = ((w_width + padding) / draw_transform.scale - wwidth) / 2
-        correct_y = ((w_height + padding) / draw_transform.scale - wheight) / 2
+        correct_x = (w_width / draw_transform.scale - wwidth) / 2
+        correct_y = (w_height / draw_transform.scale - wheight) / 2
         draw_transform.dx = -(extend.X - correct_x) * draw_transform.scale
         ' extent.Y is the lower edge, because Y grows upward. In the example the extent spans
         ' pixel rows 200 to 400 of 600.
