@@ -48,8 +48,13 @@ Class classContextMenuManager
     End Sub
 
     Friend Sub showContextMenu(mousePos As Point, Optional reset As Boolean = False)
+        If reset Then AddHandler contextMenu.Closed, AddressOf contextMenu_closedReset
         contextMenu.Show(mousePos)
-        If reset Then resetContextMenu()
+    End Sub
+
+    Private Sub contextMenu_closedReset(sender As Object, e As ToolStripDropDownClosedEventArgs)
+        RemoveHandler CType(sender, ToolStripDropDown).Closed, AddressOf contextMenu_closedReset
+        resetContextMenu()
     End Sub
 
     ''' <summary>
