@@ -118,7 +118,7 @@ Public Class classDrawingUI
             outText = Microsoft.VisualBasic.Left(outText, outText.Length - 3) & System.Environment.NewLine & "                }" & System.Environment.NewLine & System.Environment.NewLine
 
           Next
-          Clipboard.SetText(outText)
+          If outText <> "" Then Clipboard.SetText(outText)
         Else
           ' A missing file still writes to the clipboard, so the user sees the failing path.
           Beep()
