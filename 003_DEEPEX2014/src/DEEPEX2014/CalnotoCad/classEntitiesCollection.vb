@@ -154,6 +154,7 @@ Public Class classEntitiesCollection
                 g.DrawLine(drPen, 5, 5, 15, 15)
                 g.DrawLine(drPen, 15, 5, 5, 15)
         End Select
+        g.Dispose()
         Return bmp
     End Function
     ''' <summary>
@@ -357,14 +358,13 @@ Public Class classEntitiesCollection
         If f_drawReactors Then drawReactors(surf, state)
     End Sub
     Public Sub drawEntities(ByRef surf As Graphics, ByRef state As classDisplayState)
-        Try
-
-            For Each ent In entities
+        For Each ent In entities
+            Try
                 ent.draw(surf, Me, state.textscale)
-            Next
-        Catch ex As Exception
-            Console.WriteLine("Entity failed to draw")
-        End Try
+            Catch ex As Exception
+                Console.WriteLine("Entity failed to draw")
+            End Try
+        Next
     End Sub
     Public Sub drawReactors(ByRef surf As Graphics, ByRef state As classDisplayState)
         For Each rct In reactors
@@ -404,12 +404,14 @@ Public Class classEntitiesCollection
 
                             surf.DrawString(tpt.name, drFont, Brushes.GreenYellow, tpt.position.x, -tpt.position.y - (12 / textscale))
                             If f_drawPtHt Then surf.DrawString(tpt.position.z.ToString, drFont, Brushes.Orange, tpt.position.x, -tpt.position.y)
-                            surf.DrawString(tpt.pcode, drFont, Brushes.Blue, tpt.position.x, -tpt.position.y + (12 / textscale))
+                            If f_drawPtCode Then surf.DrawString(tpt.pcode, drFont, Brushes.Blue, tpt.position.x, -tpt.position.y + (12 / textscale))
                         End If
                         surf.DrawLine(tpPen, tpt.position.convert2offsetScreenPointF(pntSize, pntSize), tpt.position.convert2offsetScreenPointF(-pntSize, -pntSize))
                         surf.DrawLine(tpPen, tpt.position.convert2offsetScreenPointF(pntSize, -pntSize), tpt.position.convert2offsetScreenPointF(-pntSize, pntSize))
                     End If
                 Next
+                tpPen.Dispose()
+                drFont.Dispose()
             Else
                 ' At low zoom, each point is only a 5-unit horizontal tick in screen coordinates,
                 ' drawn without a visibility test.
@@ -561,6 +563,7 @@ Public Class classEntitiesCollection
                 If sblock IsNot Nothing Then addSimpleBlock(sblock)
             Next
         End If
+        Return sbList
     End Function
     Public Function addHatch(ByRef ent As sHatchType) As sHatchType
         'ADD LAYER IF NEEDED
@@ -712,7 +715,7 @@ Public Class classEntitiesCollection
     Friend Function importLayersFromFileToCollection(filename As String) As Collection
         Try
             Dim tempLayers = New Collection
-            Dim sr As New IO.StreamReader(filename)
+            Using sr As New IO.StreamReader(filename)
             Dim line As String
             Dim layerdata() As String
             Dim utils(4) As String
@@ -731,7 +734,7 @@ Public Class classEntitiesCollection
                     Next
                     Dim nLayer As sLayerClass = New sLayerClass(layerdata(1), Val(layerdata(2)), layerdata(3))
                     nLayer.tag = layerdata(0)
-                    If Not layerdata(4).ToUpper = "ON" Then nLayer.isLayerFrozen = False
+                    If Not layerdata(4).ToUpper = "ON" Then nLayer.isLayerON = False
                     Dim _lw As Integer = Val(layerdata(5))
                     ' A lineweight of zero or less keeps the layer's default.
                     If _lw > 0 Then nLayer.lineWeight = _lw
@@ -740,6 +743,7 @@ Public Class classEntitiesCollection
                 End If
             End While
             sr.Close()
+            End Using
             Return tempLayers
         Catch ex As Exception
             Return Nothing
