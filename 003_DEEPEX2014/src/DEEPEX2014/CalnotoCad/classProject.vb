@@ -259,12 +259,12 @@ Public Class classProject
                 ' The viewport height is divided by the row pitch, with -vspace as the positive
                 ' pitch. Height 100 and vspace -30 give 3 rows and restRows 10. Columns come from
                 ' the width the same way, and each viewport then covers one column.
-                rows = diagHtInPts \ -vspace
+                rows = CInt(Math.Floor(diagHtInPts / -vspace))
                 restRows = diagHtInPts - (rows * Math.Abs(vspace))
 
                 If rows = 0 Then rows = 1
 
-                columns = diagWidthInPts \ (hspace + pressureDiagramsWidth)
+                columns = CInt(Math.Floor(diagWidthInPts / (hspace + pressureDiagramsWidth)))
                 If columns = 0 Then columns = 1
                 selectedColumns = 1
             End If
