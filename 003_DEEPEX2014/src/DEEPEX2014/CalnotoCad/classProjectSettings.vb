@@ -165,6 +165,7 @@ Public Class classProjectSettings
         Me.settingPressureRenderAllStages = inputSettings.settingPressureRenderAllStages
         Me.settingPressureColumns = inputSettings.settingPressureColumns
         Me.baseTxtHt = inputSettings.baseTxtHt
+        Me.scaleToBaseTextHtFactor = inputSettings.scaleToBaseTextHtFactor
         Me.settingDefaultFontFamily = inputSettings.settingDefaultFontFamily
         Me.settingFlagUseCustomFont = inputSettings.settingFlagUseCustomFont
         Me.settingDiagramConsolidatePressures = inputSettings.settingDiagramConsolidatePressures
