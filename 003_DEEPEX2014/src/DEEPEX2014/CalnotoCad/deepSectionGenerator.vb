@@ -130,8 +130,8 @@ Public Class deepSectionGenerator
         ' On an empty list maxX and maxY stay 0 and the sweep adds nothing, so the result is
         ' empty.
         If points.Count > 0 Then
-            maxX = points(0).position.x
-            maxY = points(0).position.y
+            maxX = points(sortedindexarray(0)).position.x
+            maxY = points(sortedindexarray(0)).position.y
         End If
         'algoritmo per non fare inversioni ed esplosioni dell'inviluppo. va fatta solo per gli assi intersecanti ?
         For Each index As Integer In sortedindexarray
@@ -262,9 +262,9 @@ Public Class deepSectionGenerator
             ' XmlSerializer writes only public properties and fields, so the Friend lists filled
             ' by generateFromProperties are not saved.
             Dim x As New System.Xml.Serialization.XmlSerializer(Me.GetType)
-            Dim stream1 As New System.IO.StreamWriter(filename)
-            x.Serialize(stream1, Me)
-            stream1.Close()
+            Using stream1 As New System.IO.StreamWriter(filename)
+                x.Serialize(stream1, Me)
+            End Using
             Return True
         Catch ex As Exception
             ' Any failure only beeps and returns False.

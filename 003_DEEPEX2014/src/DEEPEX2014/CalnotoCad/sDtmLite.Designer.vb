@@ -98,9 +98,9 @@ Public Class sDtmLite
 
         Try
             Dim writer As New System.Xml.Serialization.XmlSerializer(Me.GetType())
-            Dim file As New System.IO.StreamWriter(filename)
-            writer.Serialize(file, Me)
-            file.Close()
+            Using file As New System.IO.StreamWriter(filename)
+                writer.Serialize(file, Me)
+            End Using
         Catch ex As Exception
             Beep()
         End Try

@@ -96,10 +96,10 @@ Public Class templateSettings
             ' Uses the runtime type, so a derived class also writes its own public properties. The
             ' constants are not written.
             Dim xmlTemplateSettings As New XmlSerializer(Me.GetType())
-            Dim serialOutputStream As New IO.StreamWriter(filename)
+            Using serialOutputStream As New IO.StreamWriter(filename)
             ' If this throws, the previous content survives only in the .bak file.
             xmlTemplateSettings.Serialize(serialOutputStream, Me)
-            serialOutputStream.Close()
+            End Using
             Return True
         Catch ex As Exception
             ' Any failure, including in the backup steps, is reported only as False.
