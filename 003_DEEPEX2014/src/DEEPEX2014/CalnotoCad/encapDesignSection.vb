@@ -1246,9 +1246,9 @@ Friend Class encapDesignSection
         soil.drawBoundary = False
         soil.isSolid = True
         Dim boring As Boring = arrayRefs.rBorings(thisSection.BoringIndex)
-        ' The base fill uses the colour of MyLayers(0), while renderBoring draws layers 1 to
-        ' Nlayers; the split loop below recolours the bands.
-        soil.fillColor = sg_helper.getClosestDXFcolorByRGB(arrayRefs.rSoils(boring.MyLayers(0).LayerIndx).Color)
+        ' The base fill uses the colour of MyLayers(1), the first of layers 1 to Nlayers that
+        ' renderBoring draws; the split loop below recolours the bands.
+        soil.fillColor = sg_helper.getClosestDXFcolorByRGB(arrayRefs.rSoils(boring.MyLayers(1).LayerIndx).Color)
         soil.color = soil.fillColor
 
         Dim hatches As New List(Of sPolylineType)
