@@ -188,11 +188,11 @@ Friend Class encapSteelBeam
 
                 If hasEndCut Then 'readJust the two points of the section stripe on the varisized beams
                     Dim locDev As Double = Math.Abs(Math.Sin(Math.PI * endCutAngle / 180.0))
-                    ' On a cut beam, each stripe's vertex(1) is shifted against rotation by
+                    ' On a cut beam, each stripe's vertex(1) is shifted along the beam axis by
                     ' stationOffset·w2/|sin(endCutAngle)|. Left and right move in opposite
                     ' directions. For example, with w2 = 100 at 90°, the first station shifts 4.
-                    tfoLeft.vertex(1) = tfoLeft.vertex(1).themA_deg(-rotation, stationOffset(i) * w2 / locDev)
-                    tfoRight.vertex(1) = tfoRight.vertex(1).themA_deg(-rotation, -stationOffset(i) * w2 / locDev)
+                    tfoLeft.vertex(1) = tfoLeft.vertex(1).themA_deg(rotation, stationOffset(i) * w2 / locDev)
+                    tfoRight.vertex(1) = tfoRight.vertex(1).themA_deg(rotation, -stationOffset(i) * w2 / locDev)
                 End If
                 simpleBlock.addEntity(tfoLeft, True)
                 simpleBlock.addEntity(tfoRight, True)
