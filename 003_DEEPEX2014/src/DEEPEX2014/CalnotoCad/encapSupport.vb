@@ -106,7 +106,13 @@ Namespace DEEPEX2014.CalnotoCad
                     TB = parentDS.arrayRefs.rTiebacks(thisSupport.Index)
                     getSupportHeight = parentDS.convDXtoBig(TB.Dfix)
 
-                Case 1, 2, 6
+                Case 6
+                    Dim WS As WaleSupport = WaleSupports(thisSupport.Index)
+                    If Not (WS Is Nothing) AndAlso Not WS.UseHydraulicWalers Then
+                        getSupportHeight = parentDS.convDXtoBig(parentDS.arrayRefs.rWaleSections(WS.SectionIndex).BM.D)
+                    End If
+
+                Case 1, 2
                     Select Case thisSupport.StrutSectionType
                         Case 1
                             Dim HS = parentDS.arrayRefs.rHydraulicStruts(thisSupport.Index)
@@ -208,7 +214,7 @@ Namespace DEEPEX2014.CalnotoCad
                 Dim actionProducedPoly As sPolylineType = actionProducedLine.getArrowHead(prj.settings.baseTxtHt, 40, True)
                 ' The label divides by the spacing S, so S must be nonzero. In Double arithmetic a
                 ' zero S gives Infinity or NaN rather than an exception.
-                Dim ReactionNote As String = String.Format("{0:0.00} " & parentDS.thisSection.ProjectInfo.UnitF & "/" & parentDS.thisSection.ProjectInfo.UnitL, Math.Abs(fx / thisSupport.S))
+                Dim ReactionNote As String = String.Format("{0:0.00} " & parentDS.thisSection.ProjectInfo.UnitF & "/" & parentDS.thisSection.ProjectInfo.UnitL, Math.Abs(thisSupport.FxST(indx) / thisSupport.S))
 
                 ' The label sits 0.3 text heights above the arrow tip.
                 Dim actionProducedText As New sTextType(ReactionNote, actionProducedLine.vertex(1).x, actionProducedLine.vertex(1).y + prj.settings.baseTxtHt * 0.3, prj.settings.baseTxtHt, 0, "0", "ByLayer") With {.alignment = textheight}
@@ -245,7 +251,7 @@ Namespace DEEPEX2014.CalnotoCad
 
                 Dim textheightEnd As Integer = 0
                 If thisSupport.WallIndexEnd = 1 Then textheightEnd = 11 'AutoCAD.TextAlignmentType.Right
-                Dim ReactionNote As String = String.Format("{0:0.00} " & parentDS.thisSection.ProjectInfo.UnitF & "/" & parentDS.thisSection.ProjectInfo.UnitL, Math.Abs(fx / thisSupport.S))
+                Dim ReactionNote As String = String.Format("{0:0.00} " & parentDS.thisSection.ProjectInfo.UnitF & "/" & parentDS.thisSection.ProjectInfo.UnitL, Math.Abs(thisSupport.FxEND(indx) / thisSupport.S))
 
                 Dim actionProducedText As New sTextType(ReactionNote, actionProducedLine.vertex(1).x, actionProducedLine.vertex(1).y + prj.settings.baseTxtHt * 0.3, prj.settings.baseTxtHt, 0, "0", "ByLayer") With {.alignment = textheightEnd}
 
@@ -641,8 +647,7 @@ Namespace DEEPEX2014.CalnotoCad
                     If Not (thisSupport.WaleBeamIndex < 0) Then
 
                         Dim thisWale = parentDS.thisSection.WaleBeams(thisSupport.WaleBeamIndex)
-                        Dim ThisWaler As WaleSupport = WaleSupports(thisWale.Index)
-                        Dim thisWaleSection As WaleSection = Project3D.WaleSections(ThisWaler.SectionIndex)
+                        Dim thisWaleSection As WaleSection = parentDS.arrayRefs.rWaleSections(thisWale.Index)
                         Dim waleyDest As Double = parentDS.convDXtoBig(thisWaleSection.BM.D)
                         ' The raker is moved off the waler by the waler depth along its own
                         ' direction. The waler is drawn at half that offset, so it sits centred
@@ -656,7 +661,7 @@ Namespace DEEPEX2014.CalnotoCad
                         renderHydraulics(blck, parentDS, thisMnStrutLength, HS, strtLngth, True, thisSupport.Angle - 90, CutOffLength, layerName)
                     Else
                         Dim encapST As New encapSteelBeam(parentDS.arrayRefs.rStruts(thisSupport.Index).BM)
-                        encapST.renderWithCuts(blck, parentDS, thisMnStrutLength.x, thisMnStrutLength.y, ang, strtLngth, cutOffDist, layerName, thisSupport.Angle - 90, thisSupport.Angle - 90)
+                        encapST.renderWithCuts(blck, parentDS, thisMnStrutLength.x, thisMnStrutLength.y, ang, strtLngth, CutOffLength, layerName, thisSupport.Angle - 90, thisSupport.Angle - 90)
                     End If
                 Case 3 'slab
                     Dim flagCutOff As Boolean
@@ -846,7 +851,7 @@ Namespace DEEPEX2014.CalnotoCad
             Dim endConnect As sSimpleBlock
             ' draw the end connector
             If Not flagCutOff Then
-                endConnect = renderConnectorBlock(insPt, parentDS, hydraulic.EndConnector, hydraulic.EndPlate, LconnectorTotal, showConnectorNormal, True, layername)
+                endConnect = renderConnectorBlock(New sVertexType(0, 0, 0), parentDS, hydraulic.EndConnector, hydraulic.EndPlate, LconnectorTotal, showConnectorNormal, True, layername)
                 If showConnectorNormal Then
                     Dim bottomStrutBit As sSimpleBlock = renderConnectorBlock(lastPt, parentDS, hydraulic.EndConnector, hydraulic.EndPlate, LconnectorTotal, showConnectorNormal, False, layername)
                     bottomStrutBit.addEntity(New sCircleType(New sVertexType(0, lastPt.y + LconnectorTotal / 2, 0), LconnectorTotal / 10), False).layer = layername
@@ -1249,13 +1254,18 @@ Namespace DEEPEX2014.CalnotoCad
                     'Uses normal walers
                     thisWaleSection = parentDS.arrayRefs.rWaleSections(thisWale.Index)
                     encapBeam = New encapSteelBeam(thisWaleSection.BM)
-                    nbeams = thisWaleSection.nBeams
+                    If thisWaleSection.UseMultipleBeams Then
+                        nbeams = thisWaleSection.nBeams
+                    Else
+                        nbeams = 1
+                    End If
                     IsChannel = thisWaleSection.IsChannel
                     SL = thisWaleSection.SL
                     SectionType = thisWaleSection.Type
                     cclear = parentDS.convDXtoBig(thisWaleSection.Cclear)
                 Case 2
                     ' concrete walers - not fully implemented
+                    SectionType = 2
             End Select
 
             Select Case SectionType
@@ -1322,7 +1332,7 @@ Namespace DEEPEX2014.CalnotoCad
                         .textureScale = 1
                         blck.addHatch(aa)
                         ' red if not active
-                        If Not (layerName = parentDS.layerName_SupportActive) Then
+                        If Not (layerName = parentDS.layerName_SupportActive OrElse layerName = parentDS.layerName_JustActive) Then
                             .fillColor = "1"
                         End If
                     End With
@@ -1429,7 +1439,7 @@ Namespace DEEPEX2014.CalnotoCad
                         .textureScale = 1
                         blck.addHatch(aa)
                         ' red if not active
-                        If Not (layerName = parentDS.layerName_SupportActive) Then
+                        If Not (layerName = parentDS.layerName_SupportActive OrElse layerName = parentDS.layerName_JustActive) Then
                             .fillColor = "1"
                         End If
                     End With
