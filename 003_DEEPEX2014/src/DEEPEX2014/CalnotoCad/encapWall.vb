@@ -185,10 +185,10 @@ Namespace DEEPEX2014.CalnotoCad
                 End If
 
                 If usesSpacing Then
-                    ' The wall name becomes part of the format string, so it must not contain { or
-                    ' }. The same holds for the beam designation, rebar names and units used
-                    ' below.
-                    name = String.Format(nametoUse & "/{0:0.##}", thisWall.S)
+                    ' The wall name is kept out of the format string, so it may contain { or }.
+                    ' The beam designation, rebar names and units used below are part of format
+                    ' strings, so they must not.
+                    name = nametoUse & String.Format("/{0:0.##}", thisWall.S)
                 Else
                     name = nametoUse
                 End If
@@ -400,7 +400,7 @@ Namespace DEEPEX2014.CalnotoCad
                             ' gap between boards. B is picked per unit system.
                             Dim El As Double = 0.95 * B
                             Dim insertPnt As sVertexType = New sVertexType(X1.x + L / 2, X1.y)
-                            Dim flagBeamFullySupported As Boolean = thisWall.W > HB Or thisWall.WallTypeClassIndex = 0 Or thisWall.WallTypeClassIndex = 0
+                            Dim flagBeamFullySupported As Boolean = thisWall.W > HB Or thisWall.WallTypeClassIndex = 0 Or thisWall.WallTypeClassIndex = 40
                             Dim X_offset_toPass As Double
                             Select Case thisWall.LagPosition
                                 Case LagPositionEnum.OutAside
@@ -1275,7 +1275,7 @@ Namespace DEEPEX2014.CalnotoCad
                 Case 0, 8, 14
                     Dim Sp As MOD_ConcreteSections.ConcreteSection = rWall.Diaphragm(0)
                     Dim RR As MOD_Concrete.Rebar = Sp.Rv, Dv As Double = parentDS.convDXtoBig(RR.D)
-                    Dim L As Double = thisWallInstance.L
+                    Dim L As Double = If(isElement, thisElement.L, thisWallInstance.L)
                     Dim insPnt As New sVertexType(insertPnt.x + dx, insertPnt.y)
                     Dim RStop As MOD_ConcreteSections.ReinforcementSet = Sp.RStop(0).clone
                     Dim Nt As Integer = RStop.N
@@ -1289,7 +1289,7 @@ Namespace DEEPEX2014.CalnotoCad
                     Dim DR As Double = parentDS.convDXtoBig(RStop.R.D)
                     For ass As Double = 0 To 180 Step ang
                         Dim Xi As Double = insPnt.themA_deg(ass - 90, DX1).x
-                        Dim line1 As New slineType(Xi, insPnt.y, Xi, insPnt.y - thisWallInstance.L, layerName_Rebars, "ByLayer")
+                        Dim line1 As New slineType(Xi, insPnt.y, Xi, insPnt.y - L, layerName_Rebars, "ByLayer")
                         Dim pl2 As sPolylineType = line1.extrude(DR, True, False)
                         blck.addPolyline(pl2)
                         blck.addHatch(New sHatchType(pl2))
@@ -2620,7 +2620,7 @@ Namespace DEEPEX2014.CalnotoCad
                         For Each s In Lx2 : blck.Add(s) : Next
 
                     Case enumDiagramType.TotalApparentEnvelope
-                        If thisWallRes.TotalApparentEnv(stageI).PressI IsNot Nothing Then
+                        If thisWallRes.TotalApparentEnv IsNot Nothing AndAlso thisWallRes.TotalApparentEnv(stageI).PressI IsNot Nothing Then
                             Dim DpL0 As New wallDiagram(thisWallRes.RES.EL, thisWallRes.TotalApparentEnv(stageI).PressI, thisWallRes.TotalApparentEnv(stageI).PressJ, stageI, True)
                             If flagImportMinMax Then DpL0.importMinMax(minMax(0), minMax(1))
                             Lx = DpL0.renderDiagram(insPnt, availableWidth, stageI, txtHt, "APPARENT_ENVELOPE", flagRenderAxis, title1, FLAGarrowDisplay, True, False, False)
