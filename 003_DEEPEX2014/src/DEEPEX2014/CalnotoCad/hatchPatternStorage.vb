@@ -279,12 +279,18 @@ Public Class HatchPatternStorage
             Dim b As New Bitmap(30, 30)
             Dim g As Graphics = Graphics.FromImage(b)
             g.Clear(foreColor)
+            g.Dispose()
             Dim t As New TextureBrush(b)
+            b.Dispose()
+            CType(p, Pen).Dispose()
             Return t
 
         Else
             Dim b As Bitmap = GenerateTextureFromPattern(pat, p, backColor, CSng(scale))
-            Return New TextureBrush(b)
+            Dim t As New TextureBrush(b)
+            b.Dispose()
+            CType(p, Pen).Dispose()
+            Return t
 
         End If
 
@@ -345,7 +351,7 @@ Public Class HatchPatternStorage
                         Dim dir As Single = line.Values(j)
 
                         If dir > 0 Then
-                            g.DrawLine(drawpen, sX + parallX + line.Xorigin + x * dirCos, sY + parallY + line.Yorigin + x * dirSin, sX + parallX + line.Xorigin + (x + dir) * dirCos, sY + parallY + line.Yorigin + (x + dir) * dirSin)
+                            g.DrawLine(drawpen, (sX + parallX + line.Xorigin + x * dirCos) * scale, (sY + parallY + line.Yorigin + x * dirSin) * scale, (sX + parallX + line.Xorigin + (x + dir) * dirCos) * scale, (sY + parallY + line.Yorigin + (x + dir) * dirSin) * scale)
                             x += dir
                         Else
                             ' Example: {0.5, -0.25} draws 0 to 0.5, then the next dash starts at
@@ -378,6 +384,8 @@ Public Class HatchPatternStorage
             Next
         Next
 
+        g.Dispose()
+        normMatrix.Dispose()
         Return b
 
     End Function
