@@ -353,11 +353,12 @@ Friend Class netDXF_IO
             layout1 = fromLayout
         End If
         Dim inDoc As DxfDocument
-        ' A file that fails to load ends the import silently. The message box below is only for a
+        ' A file that fails to load ends the import with a message. The message box below is for a
         ' load that returns Nothing.
         Try
             inDoc = netDxf.DxfDocument.Load(fname)
         Catch exc As Exception
+            MsgBox(exc.Message, MsgBoxStyle.Exclamation, "Problem importing")
             Return
         End Try
         If Not IsNothing(inDoc) Then
@@ -403,7 +404,7 @@ Friend Class netDXF_IO
 
             'processing insert
             For Each oinsert In inDoc.Inserts
-                If oinsert.Owner.Name = layout1 Then
+                If oinsert.Owner.Record.Layout.Name = layout1 Then
                     Dim outBlockReference As New sBlockReference
                     outBlockReference.position.x = oinsert.Position.X
                     outBlockReference.position.y = oinsert.Position.Y
@@ -509,12 +510,12 @@ Friend Class netDXF_IO
         ElseIf TypeOf ent Is sArcType Then
             Dim aArc As sArcType = ent
             Dim center1 As New Vector3(aArc.center.x, aArc.center.y, aArc.center.z)
-            ' sAngle is the arc's sweep in degrees, folded into 0..360. Both angles are then
-            ' negated, and the end is taken as start plus sweep. Example: start 30, end 90 gives
-            ' sweep |360+30-90| Mod 360 = 300, sA = -30 and eA = -(330 Mod 360) = -330.
-            Dim sAngle As Double = Math.Abs(360 + aArc.startAngle - aArc.endAngle) Mod 360
-            Dim sA As Double = -(aArc.startAngle Mod 360)
-            Dim eA As Double = (-((aArc.startAngle + sAngle) Mod 360))
+            ' sAngle is the arc's sweep in degrees, folded into 0..360, and the end is taken as
+            ' start plus sweep. Example: start 30, end 90 gives sweep |360+90-30| Mod 360 = 60,
+            ' sA = 30 and eA = 90.
+            Dim sAngle As Double = Math.Abs(360 + aArc.endAngle - aArc.startAngle) Mod 360
+            Dim sA As Double = aArc.startAngle Mod 360
+            Dim eA As Double = (aArc.startAngle + sAngle) Mod 360
             Dim outArc As New Arc(center1, aArc.radius, sA, eA)
             outEntity = outArc
 
@@ -740,7 +741,7 @@ Friend Class netDXF_IO
             .DIMSE2 = True,
             .DIMTXT = baseTxtHt
             }
-            dimStyleAng = New Tables.DimensionStyle("XdimStyle") With {
+            dimStyleAng = New Tables.DimensionStyle("XdimStyleAng") With {
             .DIMBLK = netDxf.Entities.DimensionArrowhead.Closed,
             .DIMADEC = 2,
             .DIMSE1 = False,
@@ -992,6 +993,7 @@ Friend Class netDXF_IO
         Dim out As New List(Of String)
 
         Dim dxfDoc = netDxf.DxfDocument.Load(fname)
+        If dxfDoc Is Nothing Then Return out
 
         For Each lay As netDxf.Objects.Layout In dxfDoc.Layouts
             out.Add(lay.Name)
