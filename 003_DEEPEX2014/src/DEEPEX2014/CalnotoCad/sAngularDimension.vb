@@ -96,7 +96,7 @@ Public Class sAngularDimension
 
         'Assemble dimension arc
         Dim dimArc As New sArcType With {.color = color, .layer = layer}
-        dimArc.definebyCenterAndPoints(angleVertex, dimOffset, ray1Vertex, ray2Vertex, True)
+        dimArc.definebyCenterAndPoints(angleVertex, dimOffset, If(orientation = AD_orientation_CLOCKWISE, ray1Vertex, ray2Vertex), If(orientation = AD_orientation_CLOCKWISE, ray2Vertex, ray1Vertex), True)
         arcs.Add(dimArc)
 
         'Assemble dimension text
@@ -109,9 +109,9 @@ Public Class sAngularDimension
         If textOverride IsNot Nothing Then
             dimText = textOverride
         Else
-            ' The value is rounded to textDecimals but always shown with one decimal. For example,
-            ' 30.456 with 2 decimals becomes 30.46 and displays as "30.5°".
-            dimText = String.Format("{0:0.0}°", Math.Round(arcLength, textDecimals))
+            ' The value is rounded to textDecimals and shown with that many decimals. For example,
+            ' 30.456 with 2 decimals becomes 30.46 and displays as "30.46°".
+            dimText = String.Format("{0:F" & textDecimals & "}°", Math.Round(arcLength, textDecimals))
         End If
 
         Dim dimTextPt As sVertexType
@@ -127,9 +127,10 @@ Public Class sAngularDimension
 
         Dim ray1Angle As Double = angleVertex.ThemBproper(ray1Vertex).getAngleDeg()
         Dim ray2Angle As Double = angleVertex.ThemBproper(ray2Vertex).getAngleDeg()
-        ' The bisector is the plain mean of the two ray angles. For example, rays at 30 and 90
-        ' give 60.
-        Dim bisectorAngleDeg As Double = ray1Angle + ((ray2Angle - ray1Angle) / 2)
+        ' The bisector is the azimuth halfway along the dimension arc, which runs clockwise from
+        ' the azimuth 270 - startAngle. For example, rays at 30 and 90 give 60, and rays at 350
+        ' and 10 give 0.
+        Dim bisectorAngleDeg As Double = (630 - dimArc.startAngle + arcLength / 2) Mod 360
 
         Dim dimTextRotation = 360 - bisectorAngleDeg
         Dim dimTextOffset As Double = dimOffset + (0.3 * textHeight)
