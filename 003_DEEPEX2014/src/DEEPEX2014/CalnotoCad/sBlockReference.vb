@@ -26,15 +26,16 @@ Public Class sBlockReference
         block.drawGDI(surf, state)
         ' Restore the saved transform so later entities are not drawn in this frame.
         surf.Transform = bkMatrix
+        bkMatrix.Dispose()
     End Sub
 
     Friend Overloads Function getBoundBox(ByRef blockDict As Dictionary(Of String, classEntitiesCollection)) As RectangleF
         If blockDict.ContainsKey(blockName) Then
             Dim block As classEntitiesCollection = blockDict(blockName)
             Dim bb As RectangleF = block.getBoundBox()
-            ' Only the size is scaled and rotation is ignored. Example: box (2,3,10,5), position
-            ' (100,0), scale 2 gives (102,3,20,10).
-            Dim nRect As New RectangleF(bb.X + position.x, bb.Y + position.y, bb.Width * scale.x, bb.Height * scale.y)
+            ' The box is scaled and rotation is ignored. Example: box (2,3,10,5), position
+            ' (100,0), scale 2 gives (104,6,20,10).
+            Dim nRect As New RectangleF(bb.X * scale.x + position.x, bb.Y * scale.y + position.y, bb.Width * scale.x, bb.Height * scale.y)
             Return nRect
         Else
             ' An unknown block name gives a zero-size box at the insertion point.
