@@ -105,6 +105,7 @@ Public Class sCircleType
                 ' circle's screen top.
                 myCircleGraphPath.AddEllipse(CSng(Me.center.x - tRadius), CSng(-(Me.center.y + tRadius)), tRadius * 2.0F, tRadius * 2.0F)
                 surf.FillPath(myBrush, myCircleGraphPath)
+                myCircleGraphPath.Dispose()
             Else
                 surf.FillEllipse(myBrush, bbox.X, -bbox.Y, bbox.Width, bbox.Height)
             End If
@@ -155,16 +156,19 @@ Public Class sCircleType
         Dim angleT1B As Double = T1.center.ThemBproper(Intersections(1)).getAngleDeg
 
 
-        ' Azimuths run clockwise from +Y, so Max minus Min is the angle facing the other circle.
+        ' Azimuths run clockwise from +Y, so Max minus Min is the angle under 180 degrees; it faces
+        ' the other circle unless the chord lies past the center, when the rest of 360 is taken.
         ' Worked example: D1 = D2 = 10 and distance 6 give chord 8, Ac = 12, angle 106.26, sector
         ' 23.18, segment 11.18 and total 22.37.
         Dim angleT1 As Double = Math.Max(angleT1A, angleT1B) - Math.Min(angleT1A, angleT1B)
+        If c1x < 0 Then angleT1 = 360.0 - angleT1
         Dim areaT1 As Double = Math.PI * T1.radius ^ 2 * angleT1 / 360.0
         Dim sT1 As Double = areaT1 - Ac
 
         Dim angleT2A As Double = T2.center.ThemBproper(Intersections(0)).getAngleDeg
         Dim angleT2B As Double = T2.center.ThemBproper(Intersections(1)).getAngleDeg
         Dim angleT2 As Double = Math.Max(angleT2A, angleT2B) - Math.Min(angleT2A, angleT2B)
+        If d1x < 0 Then angleT2 = 360.0 - angleT2
         Dim areaT2 As Double = Math.PI * T2.radius ^ 2 * angleT2 / 360.0
         Dim sT2 As Double = areaT2 - Ad
 
