@@ -103,6 +103,7 @@ Public Class sDtmLite
             End Using
         Catch ex As Exception
             Beep()
+            Throw
         End Try
 
     End Sub
