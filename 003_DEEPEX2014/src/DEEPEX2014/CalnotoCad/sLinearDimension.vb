@@ -80,7 +80,8 @@ Public Class sLinearDimension
 
     ''' <summary>
     ''' The box covers only the offset dimension line, not the text or extension lines. It is
-    ''' computed only while boundBox is Nothing; after that the stored box is returned.
+    ''' computed only while boundBox is Nothing; after that the stored box is returned until the
+    ''' dimension is moved or rotated.
     ''' </summary>
     Public Overrides Function getBoundBox() As RectangleF
         Dim a As Double = vertex(0).x, b As Double = vertex(0).y, c As Double = vertex(1).x, d As Double = vertex(1).y
@@ -151,6 +152,7 @@ Public Class sLinearDimension
             v.move(dx, dy, dz)
         Next
 
+        boundBox = Nothing
         cacheDirty = True
 
     End Sub
@@ -161,6 +163,7 @@ Public Class sLinearDimension
             v.rotateDeg(angleDeg)
         Next
 
+        boundBox = Nothing
         cacheDirty = True
 
     End Sub
@@ -251,7 +254,7 @@ Public Class sLinearDimension
         If textOverride IsNot Nothing Then
             textString = textOverride
         Else
-            textString = String.Format("{0:0.00}", Math.Round(dimL.length, textDecimals))
+            textString = Math.Round(dimL.length, textDecimals).ToString("F" & textDecimals)
         End If
 
         ' Text width is estimated at 0.7 × height per character. For example, "12.50" at 0.5 needs
