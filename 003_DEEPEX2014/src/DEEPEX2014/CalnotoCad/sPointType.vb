@@ -8,7 +8,7 @@ Public Class sPointType
     Friend position As New sVertexType
 
     Public Overrides Function getBoundBox() As RectangleF
-        ' Zero-size box at the position, built once. move and rotateDeg do not reset it.
+        ' Zero-size box at the position, built once. move and rotateDeg reset it.
         If Me.boundBox = Nothing Then
             Me.boundBox = New RectangleF(Me.position.x, Me.position.y, 0, 0)
         End If
@@ -22,6 +22,7 @@ Public Class sPointType
             Dim pen = caller.getPenFromAttributes(Me, scale)
             surf.DrawLine(pen, Me.position.convert2offsetScreenPointF(pntSize, pntSize), Me.position.convert2offsetScreenPointF(-pntSize, -pntSize))
             surf.DrawLine(pen, Me.position.convert2offsetScreenPointF(pntSize, -pntSize), Me.position.convert2offsetScreenPointF(-pntSize, pntSize))
+            Return True
         Catch ex As Exception
 
         End Try
@@ -30,9 +31,11 @@ Public Class sPointType
         Me.position.x += dx
         Me.position.y += dy
         Me.position.z += dz
+        Me.boundBox = Nothing
     End Sub
     Friend Overrides Sub rotateDeg(angleDeg As Double)
         Me.position.rotateDeg(angleDeg)
+        Me.boundBox = Nothing
     End Sub
     Public Function getPosition() As sVertexType Implements searchableByPosition.getPosition
         Return Me.position
