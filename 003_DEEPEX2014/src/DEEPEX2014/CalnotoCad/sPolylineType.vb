@@ -120,7 +120,7 @@ Public Class sPolylineType
                 Dim ver As sVertexType
                 ver = getLastVertex()
                 If ver IsNot Nothing Then
-                    For i As Integer = 0 To 1
+                    For i As Integer = 0 To 0
                         ' Only the end point of lin is added, and only when it is not within 1e-6
                         ' of the last vertex; nothing is added while the polyline is empty.
                         If Not ver.checkCoincidence(lin.vertex(1), False, 0.000001) Then
@@ -295,11 +295,11 @@ Public Class sPolylineType
         ' each value moves one index back and is negated, because the arc is now traversed the
         ' other way.
         If vertex.Count > 1 Then
-            Dim t As Double = vertex(vertex.Count - 1).bulge
+            Dim t As Double = vertex(0).bulge
             For i As Integer = 1 To vertex.Count - 1
                 vertex(i - 1).bulge = -vertex(i).bulge
             Next
-            vertex(0).bulge = -t
+            vertex(vertex.Count - 1).bulge = -t
         End If
         cacheDirty = True
 
@@ -502,7 +502,7 @@ Public Class sPolylineType
 
         For i As Integer = 0 To stopCiclo
             Dim lin As slineType
-            If i < stopCiclo Then
+            If i < maxVertex() Then
                 lin = New slineType(vertex(i), vertex(i + 1), "0", "ByLayer")
             Else
                 lin = New slineType(vertex(i), vertex(0), "0", "ByLayer")
@@ -524,7 +524,6 @@ Public Class sPolylineType
             End If
 
             If i = stopCiclo Then
-                pl.addVertex(lin.vertex(1).clone)
                 Lst.Add(pl)
                 count += 1
             End If
@@ -542,6 +541,11 @@ Public Class sPolylineType
             Return Lst
         End If
 
+
+        If Lst.Count = 1 Then
+            Lst(0) = Me
+            Return Lst
+        End If
 
         Dim Lst1 As New List(Of sPolylineType)
 
@@ -884,6 +888,7 @@ Public Class sPolylineType
             v.y += dy
             v.z += dz
         Next
+        cacheDirty = True
     End Sub
 
     Friend Overrides Sub rotateDeg(angleDeg As Double)
