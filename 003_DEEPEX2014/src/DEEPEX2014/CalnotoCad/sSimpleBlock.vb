@@ -61,7 +61,7 @@ Namespace DEEPEX2014.CalnotoCad
             prect.addVertex(New sVertexType(x + width, y + height, 0))
             prect.addVertex(New sVertexType(x, y + height, 0))
             prect.closed = True
-            addEntity(prect)
+            addEntity(prect, True)
             Return prect
 
         End Function
