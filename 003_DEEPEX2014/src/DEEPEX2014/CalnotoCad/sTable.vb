@@ -84,7 +84,10 @@ Public Class sTable
                 t.draw(surf, caller, scale)
             Next
         Catch ex As Exception
-            render()
+            Try
+                render()
+            Catch
+            End Try
         End Try
 
 
@@ -190,7 +193,7 @@ Public Class sTable
             Return New Double(columnCount + 1) {}
         End If
 
-        Dim charsMaxInColumn As Integer() = New Integer(tableContents(0).Length - 1) {}
+        Dim charsMaxInColumn As Integer() = New Integer(Math.Max(tableContents(0).Length, columnCount) - 1) {}
         For c As Integer = 0 To charsMaxInColumn.GetUpperBound(0)
             charsMaxInColumn(c) = 1
         Next
