@@ -77,11 +77,13 @@ Public Class sTextType
         Me.insertP.x += dx
         Me.insertP.y += dy
         Me.insertP.z += dz
+        Me.boundBox = Nothing
     End Sub
     Friend Overrides Sub rotateDeg(angleDeg As Double)
         Me.insertP.rotateDeg(angleDeg)
         ' The insertion point is rotated by angleDeg, and the text angle changes by -angleDeg.
         Me.rotation -= angleDeg
+        Me.boundBox = Nothing
     End Sub
 
 End Class
