@@ -1,4 +1,5 @@
 Imports System.Drawing
+Imports System.Globalization
 Imports DEEPEX2014.CalnotoCad
 
 Namespace DEEPEX2014.CalnotoCad
@@ -40,21 +41,21 @@ Public Class sTopoPointType
         Dim crlf As String = System.Environment.NewLine
         Dim str As String = ""
         ' Writes two TEXT entities of height 0.5: the name on layer ONOM_SHM at the point, and the
-        ' elevation on layer HT one unit lower in y. Numbers use the current culture's ToString
-        ' format.
+        ' elevation on layer HT one unit lower in y. Coordinates use the invariant culture; the
+        ' elevation text uses the current culture's ToString format.
         str += "  0" + crlf + "TEXT" + crlf
         str += "  8" + crlf + "ONOM_SHM" + crlf
-        str += " 10" + crlf + Me.position.x.ToString + crlf
-        str += " 20" + crlf + Me.position.y.ToString + crlf
-        str += " 30" + crlf + Me.position.z.ToString + crlf
+        str += " 10" + crlf + Me.position.x.ToString(CultureInfo.InvariantCulture) + crlf
+        str += " 20" + crlf + Me.position.y.ToString(CultureInfo.InvariantCulture) + crlf
+        str += " 30" + crlf + Me.position.z.ToString(CultureInfo.InvariantCulture) + crlf
         str += " 40" + crlf + "0.5" + crlf
         str += "  1" + crlf + " " + Me.name + crlf
 
         str += "  0" + crlf + "TEXT" + crlf
         str += "  8" + crlf + "HT" + crlf
-        str += " 10" + crlf + Me.position.x.ToString + crlf
-        str += " 20" + crlf + (Me.position.y - 1).ToString + crlf
-        str += " 30" + crlf + Me.position.z.ToString + crlf
+        str += " 10" + crlf + Me.position.x.ToString(CultureInfo.InvariantCulture) + crlf
+        str += " 20" + crlf + (Me.position.y - 1).ToString(CultureInfo.InvariantCulture) + crlf
+        str += " 30" + crlf + Me.position.z.ToString(CultureInfo.InvariantCulture) + crlf
         str += " 40" + crlf + "0.5" + crlf
         str += "  1" + crlf + Me.position.z.ToString + crlf
 
@@ -70,7 +71,7 @@ Public Class sTopoPointType
         Me.position.z = pp.z
     End Sub
     Public Overrides Function getBoundBox() As RectangleF
-        ' The box is built once and then kept. move and rotateDeg below do not reset it.
+        ' The box is built once and then kept until move or rotateDeg below resets it.
         If Me.boundBox = Nothing Then
             Me.boundBox = New RectangleF(Me.position.x, Me.position.y, 0, 0)
         End If
@@ -80,9 +81,11 @@ Public Class sTopoPointType
         Me.position.x += dx
         Me.position.y += dy
         Me.position.z += dz
+        Me.boundBox = Nothing
     End Sub
     Friend Overrides Sub rotateDeg(angleDeg As Double)
         Me.position.rotateDeg(angleDeg)
+        Me.boundBox = Nothing
     End Sub
     Public Function getPosition() As sVertexType Implements searchableByPosition.getPosition
         Return Me.position
