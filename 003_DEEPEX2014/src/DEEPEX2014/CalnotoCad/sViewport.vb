@@ -37,6 +37,8 @@ Public Class sViewport
         name = vPortName
         position.x = Xpos
         position.y = Ypos
+        origin.x = Xpos
+        origin.y = Ypos
         width = vPortWidth
         height = vPortHeight
     End Sub
@@ -122,6 +124,9 @@ Public Class sViewport
         position.x += dx
         position.y += dy
         position.z += dz
+        origin.x += dx
+        origin.y += dy
+        origin.z += dz
     End Sub
 
 End Class
