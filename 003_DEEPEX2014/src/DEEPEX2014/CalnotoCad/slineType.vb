@@ -1,4 +1,5 @@
 Imports DEEPEX2014.CalnotoCad
+Imports System.Globalization
 
 Namespace DEEPEX2014.CalnotoCad
 Public Class slineType
@@ -39,7 +40,7 @@ Public Class slineType
         Return vertex(0).distanceToVertex(vertex(1))
     End Function
     Public Overrides Function getBoundBox() As RectangleF
-        ' Built once and kept. move and rotateDeg do not reset it.
+        ' Built once and kept until this line's own methods change its vertices.
         If Me.boundBox = Nothing Then
             Dim bb As New RectangleF
 
@@ -78,8 +79,8 @@ Public Class slineType
     End Function
     ''' <summary>
     ''' Fraction is 0 at vertex(0) and 1 at vertex(1). Example: (0,0)-(10,0) with v=(2.5,0) gives
-    ''' 0.25. Only a positive Dx, else a positive Dy, is used as the divisor; when both are zero or
-    ''' negative the result is 0. The 0.001 tolerance applies to the cross product, which grows with
+    ''' 0.25. The larger of Dx and Dy in magnitude is used as the divisor; when both are zero the
+    ''' result is 0. The 0.001 tolerance applies to the cross product, which grows with
     ''' line length, so it is not a distance.
     ''' </summary>
     Friend Function getDistanceFractionFromPoint(ByRef v As sVertexType, ByVal checkIfOnLine As Boolean) As Double
@@ -93,9 +94,9 @@ Public Class slineType
         Dim Dy As Double = Me.vertex(1).y - Me.vertex(0).y
         Dim nx As Double = v.x - Me.vertex(0).x
         Dim ny As Double = v.y - Me.vertex(0).y
-        If Dx > 0 Then
+        If Dx <> 0 And Math.Abs(Dx) >= Math.Abs(Dy) Then
             Return nx / Dx
-        ElseIf Dy > 0 Then
+        ElseIf Dy <> 0 Then
             Return ny / Dy
         End If
         Return 0
@@ -130,15 +131,16 @@ Public Class slineType
         Dim str As String = ""
         str += "  0" + crlf + "LINE" + crlf
         str += "  8" + crlf + Me.layer + crlf
-        str += "  10" + crlf + vertex(0).x.ToString + crlf
-        str += "  20" + crlf + vertex(0).y.ToString + crlf
-        str += "  30" + crlf + vertex(0).z.ToString + crlf
-        str += "  11" + crlf + vertex(1).x.ToString + crlf
-        str += "  21" + crlf + vertex(1).y.ToString + crlf
-        str += "  31" + crlf + vertex(1).z.ToString + crlf
+        str += "  10" + crlf + vertex(0).x.ToString(CultureInfo.InvariantCulture) + crlf
+        str += "  20" + crlf + vertex(0).y.ToString(CultureInfo.InvariantCulture) + crlf
+        str += "  30" + crlf + vertex(0).z.ToString(CultureInfo.InvariantCulture) + crlf
+        str += "  11" + crlf + vertex(1).x.ToString(CultureInfo.InvariantCulture) + crlf
+        str += "  21" + crlf + vertex(1).y.ToString(CultureInfo.InvariantCulture) + crlf
+        str += "  31" + crlf + vertex(1).z.ToString(CultureInfo.InvariantCulture) + crlf
         Return str
     End Function
     Public Sub setFromPoints(ByVal pp1 As sTopoPointType, ByVal pp2 As sTopoPointType)
+        Me.boundBox = Nothing
         Me.vertex(0).x = pp1.position.x
         Me.vertex(0).y = pp1.position.y
         Me.vertex(0).z = pp1.position.z
@@ -147,6 +149,7 @@ Public Class slineType
         Me.vertex(1).z = pp2.position.z
     End Sub
     Public Sub setFromPoints(ByVal pp1 As sVertexType, ByVal pp2 As sVertexType)
+        Me.boundBox = Nothing
         Me.vertex(0).x = pp1.x
         Me.vertex(0).y = pp1.y
         Me.vertex(0).z = pp1.z
@@ -244,6 +247,8 @@ Public Class slineType
             Else
                 Me.vertex(1) = meet
             End If
+            Me.boundBox = Nothing
+            Return True
         Else
             Return False
         End If
@@ -318,12 +323,14 @@ Public Class slineType
         Return AA
     End Function
     Friend Overrides Sub move(dx As Double, dy As Double, dz As Double)
-        ' Vertices change in place. The cached bound box is not reset.
+        ' Vertices change in place. The cached bound box is reset.
+        Me.boundBox = Nothing
         For Each vv In Me.vertex
             vv.move(dx, dy, dz)
         Next
     End Sub
     Friend Overrides Sub rotateDeg(angleDeg As Double)
+        Me.boundBox = Nothing
         For Each vv In Me.vertex
             vv.rotateDeg(angleDeg)
         Next
