@@ -114,12 +114,13 @@ Public Class templateSettings
             ' XML keep their declared defaults.
             Dim xmlSerial As New XmlSerializer(Me.GetType())
 
-            Dim serialInputStream As New IO.StreamReader(filename)
+            Using serialInputStream As New IO.StreamReader(filename)
             Dim res As templateSettings = xmlSerial.Deserialize(serialInputStream)
 
             ' imported, close the inputstream
             serialInputStream.Close()
             Return res
+            End Using
         Catch ex As Exception
             ' A missing file or unreadable XML gives Nothing, so callers must check the result.
             Return Nothing
