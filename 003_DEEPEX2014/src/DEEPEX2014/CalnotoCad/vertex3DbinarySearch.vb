@@ -147,6 +147,24 @@ Friend Class vertex3DBinarySearch
 
     End Function
 
+    'first position in the sorted list with value above low and not above high, -1 if none
+    Private Function findFirstIndexInBand(ByVal low As Double, ByVal high As Double, ByVal coordindex As Integer) As Integer
+        Dim lo As Integer = 0
+        Dim hi As Integer = sortedX.Count
+        Do While lo < hi
+            Dim mid As Integer = (lo + hi) \ 2
+            If getXYZsortedVal(mid, coordindex) <= low Then
+                lo = mid + 1
+            Else
+                hi = mid
+            End If
+        Loop
+        If lo < sortedX.Count AndAlso getXYZsortedVal(lo, coordindex) <= high Then
+            Return lo
+        End If
+        Return -1
+    End Function
+
     'individuate due coordinate sulla prima coordinata dei punti
     'vengono cercate tutte le x tra min e max durante la ricerca devo mantenere traccia dell'indice i
 
@@ -156,6 +174,7 @@ Friend Class vertex3DBinarySearch
 
         'cerca il primo indice valido corrispondente ad X
         Dim currIndex As Integer = findFirstMatchingIndex(startTarget, coordindex, tolerance)
+        If currIndex = -1 Then currIndex = findFirstIndexInBand(startTarget - tolerance, endTarget + tolerance, coordindex)
 
 
         'se il valore non è presente torna una lista vuota
