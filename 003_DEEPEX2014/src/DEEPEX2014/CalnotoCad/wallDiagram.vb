@@ -264,7 +264,7 @@ Friend Class wallDiagram
             minScale = i
             maxScale = j
 
-            If labelsCount > DIAGRAM_DEFLECTION Then
+            If labelsCount > DIAGRAM_DEFLECTION And stepScale <> 1000 Then
                 idx += 1
             End If
             If labelsCount <= DIAGRAM_DEFLECTION Or stepScale = 1000 Then
@@ -350,7 +350,7 @@ Friend Class wallDiagram
 
         If flagRenderAxis Then
             Dim axisBlock = renderHorizontalScaleAxis(localIP2, minScale, maxScale, stepScale, wScale, txtHt, axisLabel, "AXES", 0)
-            Dim l1 As New slineType(localIP1.x, topElevation - localIP1.y, localIP1.x, bottomElevation - localIP1.y, "0", "ByLayer")
+            Dim l1 As New slineType(localIP1.x, localIP1.y + topElevation, localIP1.x, localIP1.y + bottomElevation, "0", "ByLayer")
             axisBlock.addEntity(l1)
             outList.Add(axisBlock)
         End If
@@ -449,7 +449,7 @@ Friend Class wallDiagram
             For i As Integer = 0 To valuesList.Count - 1 Step step1
 
                 Dim p1 As New sVertexType(localIP1.x + coeff * valuesList(i).value * wScale, localIP1.y + valuesList(i).elevation, 0)
-                Dim s1 As New slineType(p1, New sVertexType(localIP1.x, valuesList(i).elevation, 0), "0", "ByLayer")
+                Dim s1 As New slineType(p1, New sVertexType(localIP1.x, localIP1.y + valuesList(i).elevation, 0), "0", "ByLayer")
                 Dim sE = outBlk.addEntity(s1)
                 sE.layer = layerName
                 ' Shafts no longer than one text height get no arrowhead.
