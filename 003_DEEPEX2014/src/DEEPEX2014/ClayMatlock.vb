@@ -112,11 +112,11 @@ Public Class ClayMatlock
             If -thiszz < Uo Then
                 'if it is under water or the depth is less than the depth from which on the curve py is a parabola
                 zMT = 15 * y50Z
-                dataPMT = dataPMT & " " & Umult * zMT & " " & L * Pmult * Math.Max((0.72 * (thiszz / Uo) * PultZ), (0.1 * PultZ))
+                dataPMT = dataPMT & " " & Umult * zMT & " " & L * Pmult * Math.Max((0.72 * (-thiszz / Uo) * PultZ), (0.1 * PultZ))
                 zMT = 20 * y50Z
                 ' The 1.00001 factors make this force slightly larger than the 15·y50 point rather
                 ' than equal to it.
-                dataPMT = dataPMT & " " & Umult * zMT & " " & L * Pmult * Math.Max((0.72 * (thiszz / Uo) * PultZ * 1.00001), (0.100001 * PultZ))
+                dataPMT = dataPMT & " " & Umult * zMT & " " & L * Pmult * Math.Max((0.72 * (-thiszz / Uo) * PultZ * 1.00001), (0.100001 * PultZ))
             Else
                 zMT = 15 * y50Z
                 dataPMT = dataPMT & " " & Umult * zMT & " " & L * Pmult * (0.72 * PultZ * 1.00001)
@@ -202,10 +202,10 @@ Public Class ClayMatlock
             If -thiszz < Uo Then
                 zMT = 15 * y50Z
                 Ufem(15) = Umult * zMT
-                Pfem(15) = L * Pmult * Math.Max((0.72 * (thiszz / Uo) * PultZ), (0.1 * PultZ))
+                Pfem(15) = L * Pmult * Math.Max((0.72 * (-thiszz / Uo) * PultZ), (0.1 * PultZ))
                 zMT = 20 * y50Z
                 Ufem(16) = Umult * zMT
-                Pfem(16) = L * Pmult * Math.Max((0.72 * (thiszz / Uo) * PultZ * 1.00001), (0.100001 * PultZ))
+                Pfem(16) = L * Pmult * Math.Max((0.72 * (-thiszz / Uo) * PultZ * 1.00001), (0.100001 * PultZ))
             Else
                 zMT = 15 * y50Z
 
