@@ -275,7 +275,7 @@ Partial Public Class WaleSegment
         WSEC.SL.Fc = MCONC(WSEC.ConcMatIndex).Fc
         WSEC.SL.Fy = MREB(WSEC.RebarMatIndex).Fb
         WSEC.SL.Fcd = WSEC.SL.Fc
-        WSEC.SL.Fyd = WSEC.SL.Fyd
+        WSEC.SL.Fyd = WSEC.SL.Fy
         '********************* This time, CSEC has copied the reinforcement info----------
         WSEC.SL.RebarMatIndex = WSEC.RebarMatIndex
         WSEC.SL.Copy(CSEC)
@@ -348,9 +348,9 @@ Partial Public Class WaleSegment
                                 LDB, SOIL_STRENGTH, ApplyMinimumReductionFactor, Sh_Capacity, UseShearRfForRecord,
                                 DS.ProjectInfo, False, PHI_MAT, 0.0, 0.0)
 
-            LDB.Mx = MyWaler.RES(MyN).MI(I)
-            LDB.P = MyWaler.RES(MyN).PI(I)
-            LDB.Vx = MyWaler.RES(MyN).VI(I)
+            LDB.Mx = MyWaler.RES(MyN).MJ(I)
+            LDB.P = MyWaler.RES(MyN).PJ(I)
+            LDB.Vx = MyWaler.RES(MyN).VJ(I)
 
             MyWaler.RES(MyN).VcapR(I) = MyRC.ConcreteSection_ShearCapacity(CSEC, CC, res,
                              LDB, SOIL_STRENGTH, ApplyMinimumReductionFactor, Sh_Capacity, UseShearRfForRecord,
@@ -393,7 +393,7 @@ Partial Public Class WaleSegment
         MyScaleY = MyG.ScaleY
 
         ii = R.x.GetUpperBound(0)
-        a4 = FindAnglefromX(R.x(i2), R.y(i2), R.x(0), R.y(0))
+        a4 = FindAnglefromX(R.x(ii), R.y(ii), R.x(0), R.y(0))
         If MyG.ReverseY Then
             If ShowType = 0 Or ShowType = 1 Then
                 For i4 = 0 To ii
@@ -411,7 +411,7 @@ Partial Public Class WaleSegment
                     i1 = Xo + (R.x(a) - MyG.Xmin) * MyScaleX
                     j1 = Yo + (MyG.Ymax - R.y(a)) * MyScaleY
                     ' Labels are letters taken in index order, starting at A.
-                    MyText2 = (Chr(Asc("A") + a))
+                    MyText2 = PointLabel(a)
                     ii = a - 1
                     If a = 0 Then ii = j2
                     If a = i2 - 1 Then ii = 0
@@ -421,7 +421,22 @@ Partial Public Class WaleSegment
                 Next a
             End If
         End If
+        MyPen.Dispose()
+        MyFont.Dispose()
+        MyBrush.Dispose()
+        MyText.Dispose()
     End Sub
+
+    Private Function PointLabel(ByVal n As Integer) As String
+        Dim s As String = ""
+        n += 1
+        Do While n > 0
+            n -= 1
+            s = Chr(Asc("A") + (n Mod 26)) & s
+            n \= 26
+        Loop
+        Return s
+    End Function
     Public Sub Draw_Waler_Displacements(ByRef g As Drawing.Graphics, ByVal MyN As Integer, ByRef W As WalerBeamResults, ByVal MyG As GraphSetting, ByVal SCLDraw As Double, ByVal Xo As Double, ByVal Yo As Double, ByRef MyFillBrush As SolidBrush, ByRef Offset As Double, ByRef MyI As ProjectInformation, ByRef ShowMyMinMax As Boolean)
         Draw_Along_Points(g, W, MyG, SCLDraw, Xo, Yo, MyFillBrush, Pens.Black, Offset, W.RES(MyN).DYI, W.RES(MyN).DYJ, MyI.RoundDX, MyI.UnitD, False, ShowMyMinMax)
     End Sub
@@ -480,6 +495,9 @@ Partial Public Class WaleSegment
         Catch ex As Exception
 
         End Try
+        MyFont.Dispose()
+        MyBrush.Dispose()
+        gp.Dispose()
 
     End Sub
 
