@@ -300,6 +300,8 @@ Friend Class ConcreteCirHoSec
 
         End If
 
+        PRS.Copy(myclonedSection.PRS)
+
         myclonedSection.ParametrizationConcreteSection()
 
         Return myclonedSection
