@@ -276,6 +276,7 @@ Friend Class ConcreteCirSec
         tempsection.ConcreteId = Me.ConcreteId
         tempsection.SteelRebarId = Me.SteelRebarId
         tempsection.ShearSpace = Me.ShearSpace
+        tempsection.sh = Me.sh
 
         tempsection.hasUserDefinedReinforcement = Me.hasUserDefinedReinforcement
         If (Me.hasUserDefinedReinforcement) Then
@@ -494,6 +495,7 @@ Friend Class ConcreteCirSec
         Me.ConcreteId = concretesection.ConcMatIndex
         Me.SteelRebarId = concretesection.RebarMatIndex
         Me.ShearSpace = concretesection.Sv
+        Me.sh = concretesection.Sh
         'copy user defined section
         concretesection.Copy(Me.SectionConcreteSection)
         ' The lists are cleared before refilling, so repeated calls don't duplicate entries. If
