@@ -567,8 +567,8 @@ NEXTIX:
                     ' Non-negative axial is checked against the load-vector capacity. Negative
                     ' axial is checked against the second axial capacity at the given moment.
                     If PR >= 0 Then
-                        RATP = PR / KWB
-                        BC(J).Pcap = KWB
+                        RATP = PR / (KWB / MyFS)
+                        BC(J).Pcap = KWB / MyFS
                     Else
                         RATP = PR / kaP
                         BC(J).Pcap = kaP
