@@ -209,7 +209,7 @@ Class ConcreteOctaSec
         Return getA()
     End Function
     Public Overrides Function cloneMe()
-        Dim s1 As New ConcreteCirSec(Me.Name)
+        Dim s1 As New ConcreteOctaSec(Me.Name)
         s1.SectionType = Me.SectionType
         s1.D = Me.D
         s1.hc = Me.hc
@@ -473,7 +473,7 @@ Class ConcreteOctaSec
         Dim usegamma As Boolean = True
         Dim ConsiderIndexTolerance As Boolean = True
         Dim myphi As Double = GFRP_DesignCode.Return_PHI_MAT(usegamma, ConsiderIndexTolerance)
-        DetailedSection.GenerateEnvelope(Project3D.Concrete, Project3D.RebarSteel, SectionConcreteSection, ConcreteCodes(ConcCodeIndex), myphi, Project3D.GeneralInfo, False, False, 0)
+        DetailedSection.GenerateEnvelope(Project3D.RebarSteel, Project3D.Concrete, SectionConcreteSection, ConcreteCodes(ConcCodeIndex), myphi, Project3D.GeneralInfo, False, False, 0)
 
         'YY PART
         SectionConcreteSectionYY = New MOD_ConcreteSections.ConcreteSection(1)
@@ -577,7 +577,7 @@ Class ConcreteOctaSec
     End Function
 
     Public Function getMass() As Object
-        Dim A As Double = Math.PI * D ^ 2 / 4 * Project3D.Concrete(ConcreteId).g
+        Dim A As Double = 0.828 * D ^ 2 * Project3D.Concrete(ConcreteId).g
         If hasSteelBeams Then
             Dim i As Integer
             For i = 1 To PositionedBeams.Count
