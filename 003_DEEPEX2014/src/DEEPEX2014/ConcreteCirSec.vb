@@ -106,10 +106,10 @@ Friend Class ConcreteCirSec
                 JJ = Me.PositionedBeams(I - 1).BM.Ixx
                 AR = Me.PositionedBeams(I - 1).BM.Iyy
                 ' The same formula with 90° added, so each profile contributes its other principal
-                ' inertia. The offset term still uses y.
+                ' inertia. The offset term uses x.
                 ANG = (90 + Me.PositionedBeams(I - 1).BM.Rotation) / 360 * Math.PI * 2
                 AA = Me.PositionedBeams(I - 1).BM.A
-                Ieq = Ieq + II / WW * ((JJ + AR) / 2 + (JJ - AR) / 2 * Math.Cos(2 * ANG) + AA * Me.PositionedBeams(I - 1).y ^ 2)
+                Ieq = Ieq + II / WW * ((JJ + AR) / 2 + (JJ - AR) / 2 * Math.Cos(2 * ANG) + AA * Me.PositionedBeams(I - 1).x ^ 2)
             Next I
 
         End If

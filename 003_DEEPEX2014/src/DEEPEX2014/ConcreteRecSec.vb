@@ -129,7 +129,7 @@ Friend Class ConcreteRecSec
                 ' rotation 0, cos(pi) = -1, so the beam contributes Iyy here where getI uses Ixx.
                 d = CSng(Math.PI / 2 + Me.PositionedBeams.Item(i - 1).BM.Rotation / 360 * Math.PI * 2)
                 C = CSng(Me.PositionedBeams.Item(i - 1).BM.A)
-                Me.Ieq = Me.Ieq + E2 / E1 * ((a + B) / 2 + (a - B) / 2 * System.Math.Cos(2 * d) + C * Me.PositionedBeams.Item(i - 1).y ^ 2)
+                Me.Ieq = Me.Ieq + E2 / E1 * ((a + B) / 2 + (a - B) / 2 * System.Math.Cos(2 * d) + C * Me.PositionedBeams.Item(i - 1).x ^ 2)
             Next
         End If
 
@@ -271,6 +271,7 @@ Friend Class ConcreteRecSec
         Zsez.Atrans = Me.Atrans
         Zsez.Strans = Me.Strans
         Zsez.Nstirrups = Me.Nstirrups
+        Zsez.ShearSpace = Me.ShearSpace
         Zsez.Ieq = Me.Ieq
         Zsez.Aeq = Me.Aeq
         Zsez.ConcreteId = Me.ConcreteId
@@ -299,6 +300,7 @@ Friend Class ConcreteRecSec
 
         ' This rebuilds the clone's ConcreteSection from its copied fields, so the clone does not
         ' share SectionConcreteSection with the original.
+        Me.PRS.Copy(Zsez.PRS)
         Zsez.ParametrizationConcreteSection()
         Return Zsez
 
@@ -338,6 +340,7 @@ Friend Class ConcreteRecSec
         x.WriteElementString("Nstirrups", Me.Nstirrups)
         x.WriteElementString("Atrans", Me.Atrans)
         x.WriteElementString("Strans", Me.Strans)
+        x.WriteElementString("NameTrans", Me.NameTrans)
 
         x.WriteElementString("Ieq", Me.Ieq)
         x.WriteElementString("Aeq", Me.Aeq)
@@ -402,6 +405,8 @@ Friend Class ConcreteRecSec
                     Me.Atrans = k.InnerText
                 Case Is = "Strans"
                     Me.Strans = k.InnerText
+                Case Is = "NameTrans"
+                    Me.NameTrans = k.InnerText
 
                 Case Is = "Ieq"
                     Me.Ieq = k.InnerText
