@@ -211,6 +211,7 @@ Public Class ConformingPolySurface
         ' coordinates along p2 - p1 and p3 - p1.
         Dim x() As Double = {0, 0, 0} 'x=lab+(lal-lab)*x(0) 
         For i = 0 To meshTriangles.Count - 1
+            x = New Double() {0, -1, -1}
             Call IntersectSurface(i, ab, lab, x)
             ' u, v and u + v within [0, 1], with tolerance, put the hit inside or on the triangle.
             If x(1) >= 0.0 - tol_RayCast And x(1) <= 1.0 + tol_RayCast Then

@@ -407,6 +407,7 @@ Public Class FEsurface3D
         Dim retges As New List(Of surfacePoint)
         Dim x(2) As Double
         For i = 0 To meshTriangles.Count - 1
+            x = New Double() {0, -1, -1}
             Me.IntersectSurface(i, labo, la, x)
             ' u >= 0, v >= 0 and u + v <= 1, each widened by tol_RayCast, mean the line meets the
             ' triangle inside it or on its edges.
@@ -460,6 +461,7 @@ Public Class FEsurface3D
         Dim retges As New List(Of surfacePoint)
         Dim x(2) As Double
         For i = 0 To meshTriangles.Count - 1
+            x = New Double() {0, -1, -1}
             Me.IntersectSurface(i, labo, la, x)
             If x(1) >= 0 - tol_RayCast And x(1) <= 1 + tol_RayCast Then
                 If x(2) >= 0 - tol_RayCast And x(2) <= 1 + tol_RayCast Then

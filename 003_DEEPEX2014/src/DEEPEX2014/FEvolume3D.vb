@@ -106,6 +106,7 @@ Public Class FEvolume3D
             ' tempInt receives (t, u, v): t along the segment, u and v the weights on edges p1-p2
             ' and p1-p3. The hit is inside the triangle when u >= 0, v >= 0 and u + v <= 1, each
             ' within tol_RayCast.
+            tempInt = New Double() {0, -1, -1}
             Me.IntersectSurface(k1, lac, lab, tempInt)
             If tempInt(1) >= 0 - Me.tol_RayCast And tempInt(1) <= 1 + Me.tol_RayCast Then
                 If tempInt(2) >= 0 - Me.tol_RayCast And tempInt(2) <= 1 + Me.tol_RayCast Then
@@ -166,6 +167,7 @@ Public Class FEvolume3D
         Dim listP1Tri As New List(Of surfacePoint)
         Dim listP2Tri As New List(Of surfacePoint)
         For k1 = 0 To Me.meshTriangles.Count - 1
+            tempInt = New Double() {0, -1, -1}
             Me.IntersectSurface(k1, lac, lab, tempInt)
             If tempInt(1) >= 0 - Me.tol_RayCast And tempInt(1) <= 1 + Me.tol_RayCast Then
                 If tempInt(2) >= 0 - Me.tol_RayCast And tempInt(2) <= 1 + Me.tol_RayCast Then
