@@ -103,7 +103,7 @@ Public Class ConnectionBeamToBeam
     ''' </summary>
     Public Sub createELements(ByRef eleid As Integer)
         If connectionType = connectionType_spring Then
-            For i = 0 To nodei.Count - 1
+            For i = 0 To Math.Min(nodei.Count, nodej.Count) - 1
                 Me.springs.Add(New FEspring6DOFelastic3D(eleid + 1, nodei(i), nodej(i), Kx, Ky, Kz, Krx, Kry, Krz))
                 eleid += 1
             Next
@@ -132,7 +132,7 @@ Public Class ConnectionBeamToBeam
     ''' </summary>
     Public Sub recordStage(ByRef outputfile As System.IO.StreamWriter, ByRef Active As Boolean)
         If Active = True Then
-            For i = 0 To Me.nodei.Count - 1
+            For i = 0 To Math.Min(Me.nodei.Count, Me.nodej.Count) - 1
                 If connectionType = connectionType_rigid Then
                     outputfile.WriteLine("equalDof " + Me.nodej(i).id.ToString + " " + nodei(i).id.ToString)
                 ElseIf connectionType = connectionType_translational Then
