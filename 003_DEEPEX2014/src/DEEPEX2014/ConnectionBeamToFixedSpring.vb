@@ -25,9 +25,10 @@ Namespace DEEPEX2014
 
         Public Sub createInterface(ByRef beam As FEgenericBeam3D, ByRef eleid As Integer)
 
+            nodei = Nothing
             For i = 0 To beam.beamNodes.Count - 1
                 ' Takes the first beam node within 0.0001 in every coordinate. If none matches,
-                ' nodei keeps its previous value, which is Nothing on the first call.
+                ' nodei stays Nothing and no spring is built.
                 If Math.Abs(beam.beamNodes(i).x - xc) <= 0.0001 Then
                     If Math.Abs(beam.beamNodes(i).y - yc) <= 0.0001 Then
                         If Math.Abs(beam.beamNodes(i).z - zc) <= 0.0001 Then
@@ -37,6 +38,10 @@ Namespace DEEPEX2014
                     End If
                 End If
             Next
+
+            If nodei Is Nothing Then
+                Throw New InvalidOperationException("No node of beam " & beamtag & " lies at the connection coordinates.")
+            End If
 
             ' The new id is eleid + 1, and the ByRef counter is advanced. For example, eleid 10
             ' gives spring 11 and leaves the counter at 11.
