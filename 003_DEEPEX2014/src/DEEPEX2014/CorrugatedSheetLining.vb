@@ -125,6 +125,9 @@ Friend Class corrugatedSheetLining
         sectionGraphics.drawline(CentrLine, -sectionGraphics.width * 0.4 / scale, sectionGraphics.width * 0.4 / scale, -L / 2, -L / 2, scale, scale)
         sectionGraphics.drawline(CentrLine, -sectionGraphics.width * 0.4 / scale, sectionGraphics.width * 0.4 / scale, L / 2, L / 2, scale, scale)
         sectionGraphics.RenderInPicture(graphics)
+        CentrLine.Dispose()
+        Brus.Dispose()
+        p.Dispose()
     End Sub
 
 
