@@ -151,7 +151,7 @@ Public Class FEbeamEuler3D
     End Function
     Public Function getM2max(ByRef n3 As Double()) As Object
         Dim L As Double = Math.Sqrt((nodei.x - nodej.x) ^ 2 + (nodei.y - nodej.y) ^ 2 + (nodei.z - nodej.z) ^ 2)
-        Dim res As Double = M2(0)
+        Dim res As Double = -M2(0)
         For i = 0 To 10
             res = Math.Max(res, getM2(i * L / N_ref, n3))
         Next
@@ -159,7 +159,7 @@ Public Class FEbeamEuler3D
     End Function
     Public Function getM2min(ByRef n3 As Double()) As Object
         Dim L As Double = Math.Sqrt((nodei.x - nodej.x) ^ 2 + (nodei.y - nodej.y) ^ 2 + (nodei.z - nodej.z) ^ 2)
-        Dim res As Double = M2(0)
+        Dim res As Double = -M2(0)
         For i = 0 To 10
             res = Math.Min(res, getM2(i * L / N_ref, n3))
         Next
