@@ -239,7 +239,7 @@ Partial Module MOD_DeepCalculator
                             End If
 
                             MyW.RES.PmaxST(st2) = Math.Max(MyW.RES.P(s, st2), MyW.RES.PmaxST(st2))
-                            MyW.RES.PminST(st2) = Math.Max(MyW.RES.P(s, st2), MyW.RES.PminST(st2))
+                            MyW.RES.PminST(st2) = Math.Min(MyW.RES.P(s, st2), MyW.RES.PminST(st2))
 
                             MyW.RES.HoopMax(st2) = Math.Max(MyW.RES.HoopI(s, st2), MyW.RES.HoopMax(st2))
                             MyW.RES.HoopMin(st2) = Math.Min(MyW.RES.HoopI(s, st2), MyW.RES.HoopMin(st2))
@@ -265,7 +265,7 @@ Partial Module MOD_DeepCalculator
                 ' Pmax and Pmin are running envelopes. The log lines print the value accumulated
                 ' so far, not this stage's own value.
                 MyW.RES.Pmax = Math.Max(MyW.RES.Pmax, MyW.RES.PmaxST(st2))
-                MyW.RES.Pmin = Math.Max(MyW.RES.Pmin, MyW.RES.PminST(st2))
+                MyW.RES.Pmin = Math.Min(MyW.RES.Pmin, MyW.RES.PminST(st2))
                 If MyScratch IsNot Nothing Then MyScratch.WriteMSG("        Stage " & st2 & " : Pmax = " & MyW.RES.Pmax)
                 If MyScratch IsNot Nothing Then MyScratch.WriteMSG("        Stage " & st2 & " : Pmin = " & MyW.RES.Pmin)
 
@@ -431,21 +431,15 @@ Partial Module MOD_DeepCalculator
                         ' VG1 is the more negative end shear clipped to <= 0, and VG2 the larger
                         ' one clipped to >= 0. For example, VI = -20, VJ = 15 gives VG1 = -20, VG2
                         ' = 15, while VI = 10, VJ = 15 gives VG1 = 0, VG2 = 15.
+                        ' Math.Min and Math.Max return NaN when either argument is NaN, so a NaN
+                        ' end shear is set to 0 first and the other end keeps its value.
+                        If Double.IsNaN(MyW.RES.VI(s, st2)) Then MyW.RES.VI(s, st2) = 0
+                        If Double.IsNaN(MyW.RES.VJ(s, st2)) Then MyW.RES.VJ(s, st2) = 0
                         Dim VG1 As Double = Math.Min(MyW.RES.VI(s, st2), MyW.RES.VJ(s, st2))
                         Dim VG2 As Double = Math.Max(MyW.RES.VI(s, st2), MyW.RES.VJ(s, st2))
 
                         VG1 = Math.Min(0, VG1)
                         VG2 = Math.Max(0, VG2)
-                        ' Math.Min and Math.Max return NaN when either argument is NaN, so a NaN
-                        ' end shear survives the clipping above and is caught here.
-                        If Double.IsNaN(VG1) Then
-                            VG1 = 0
-                            MyW.RES.VI(s, st2) = 0
-                        End If
-                        If Double.IsNaN(VG2) Then
-                            VG2 = 0
-                            MyW.RES.VI(s, st2) = 0
-                        End If
 
                         Vcap1 = MyW.RES.VultL(s, st2)
                         Vcap2 = MyW.RES.VultR(s, st2)
@@ -453,6 +447,7 @@ Partial Module MOD_DeepCalculator
                         ' Capacity is tested with <> 0 and the ratio is taken as an absolute
                         ' value, so a negative capacity still yields a positive ratio. Zero
                         ' capacity gives 100.
+                        RAT1 = 0
                         If VG1 <> 0 Then
                             If Vcap1 <> 0 Then
                                 RAT1 = Math.Abs(VG1 / Vcap1)
@@ -464,6 +459,7 @@ Partial Module MOD_DeepCalculator
                             VcapL = Vcap1 : RAT1max = RAT1 : iVCap = s : jVCap = st2
                         End If
 
+                        RAT2 = 0
                         If VG2 <> 0 Then
                             If Vcap2 <> 0 Then
                                 RAT2 = Math.Abs(VG2 / Vcap2)
@@ -596,7 +592,7 @@ Partial Module MOD_DeepCalculator
             If ListofsurCharge IsNot Nothing Then
                 For Each item In ListofsurCharge
                     item.X1 = Math.Round(item.X(0), c)
-                    item.X2 = Math.Round(item.X(0), c)
+                    item.X2 = Math.Round(item.X(1), c)
                     ' The stage count comes from IsActive, so Q and the second dimension of Z must
                     ' reach at least that upper bound.
                     For st = 0 To item.IsActive.GetUpperBound(0)
