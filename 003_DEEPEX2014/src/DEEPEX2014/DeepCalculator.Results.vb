@@ -252,17 +252,17 @@ Partial Module MOD_DeepCalculator
             Dim Tx As Double = v.Rx(MyN) + v.FKo(MyN) * Math.Cos(Ang)
             Dim Ty As Double = v.Ry(MyN) + v.FKo(MyN) * Math.Sin(Ang)
             Dim RT As Double = Math.Sqrt(Tx ^ 2 + Ty ^ 2)
-            ' With FKact = 20 and FKo = 50, RT = 35 gives a KaKo ratio of (35 - 20) / 50 = 0.3,
-            ' and RT = 60 gives a KoKp ratio of 0.2. RT at or above FKpass, and any RT no branch
-            ' matches, falls through to full passive.
+            ' With FKact = 20, FKo = 50 and FKpass = 100, RT = 35 gives a KaKo ratio of
+            ' (35 - 20) / (50 - 20) = 0.5, and RT = 60 gives a KoKp ratio of 0.2. RT at or above
+            ' FKpass, and any RT no branch matches, falls through to full passive.
             If RT <= v.FKact(MyN) Then
                 DeepCalculator.Drive_Ka(MyN, w, -1, 0, w.Nd())
             ElseIf RT < v.FKo(MyN) And RT > v.FKact(MyN) Then
-                DeepCalculator.Drive_KaKo(MyN, w, -1, ((RT) - v.FKact(MyN)) / v.FKo(MyN))
+                DeepCalculator.Drive_KaKo(MyN, w, -1, ((RT) - v.FKact(MyN)) / (v.FKo(MyN) - v.FKact(MyN)))
             ElseIf RT = v.FKo(MyN) Then
                 DeepCalculator.Drive_Ko(MyN, w, -1)
             ElseIf RT > v.FKo(MyN) And RT < v.FKpass(MyN) Then
-                DeepCalculator.Resist_KoKp(MyN, w, -1, ((RT) - v.FKo(MyN)) / v.FKo(MyN))
+                DeepCalculator.Resist_KoKp(MyN, w, -1, ((RT) - v.FKo(MyN)) / (v.FKpass(MyN) - v.FKo(MyN)))
             Else
                 DeepCalculator.Resist_Kp(MyN, w, -1, 0, w.Nd())
             End If
