@@ -492,10 +492,12 @@ Again:
         ' span is done.
         Dim MNH As Double = DX(Abotted_jIndex(0))
         i = 1
-        Place_MomentFromNodeToNode(MyN, MyWALL, DX, MyT, MyQ, MyV, MyH, ReferToZero, Abotted_jIndex(0), Abotted_jIndex(1), Winst) 'and only one side load
+        If Abotted_jIndex.GetUpperBound(0) >= 1 Then
+            Place_MomentFromNodeToNode(MyN, MyWALL, DX, MyT, MyQ, MyV, MyH, ReferToZero, Abotted_jIndex(0), Abotted_jIndex(1), Winst) 'and only one side load
 
-        DX(Abotted_jIndex(1)) = 0
-        DX(Abotted_jIndex(0)) = MNH
+            DX(Abotted_jIndex(1)) = 0
+            DX(Abotted_jIndex(0)) = MNH
+        End If
         If Abotted_jIndex.GetUpperBound(0) > 1 Then
             For i = 1 To Abotted_jIndex.GetUpperBound(0) - 1
                 Place_MomentFromNodeToNode(MyN, MyWALL, DX, MyT, MyQ, MyV, MyH, ReferToZero, Abotted_jIndex(i), Abotted_jIndex(i + 1), Winst) 'and only one side load
