@@ -121,6 +121,7 @@ Partial Module MOD_DeepCommandCenter
 
                 End If
 
+                If DS.Staging(0).S Is Nothing Then DS.Staging(0).S = New List(Of Stage)
                 DS.Staging(0).S.Add(ST)
 
             End If
@@ -667,6 +668,9 @@ Partial Module MOD_DeepCommandCenter
 
             Dim WSectionIndex As Integer = DS.MyWallIndex(w1)
             Dim WS As Wall = P3.WallSections(WSectionIndex)
+
+            If MyVC.MyNumber Is Nothing = True Then Exit Sub
+            If MyVC.MyNumber.Count = 0 Then Exit Sub
 
             ' Spacing never drops below 0.01.
             WS.S = Math.Max(MyVC.MyNumber(0), 0.01)
