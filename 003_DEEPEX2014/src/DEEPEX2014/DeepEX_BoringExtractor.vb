@@ -61,9 +61,25 @@ Public Class DeepEX_BoringExtractor
         If String.IsNullOrWhiteSpace(SchemaInstructionsFileLocation) Then Throw New InvalidOperationException("SchemaInstructionsFileLocation is not set.")
 
         Dim fileId = Await UploadPdfAsync(pdfPath)
-        Dim raw = Await ExtractBoringsWithAssistantAsync(fileId, SchemaInstructionsFileLocation, userInstruction, assistantId, model)
+        Dim raw As String = Nothing
+        Dim failure As Exception = Nothing
+        Try
+            raw = Await ExtractBoringsWithAssistantAsync(fileId, SchemaInstructionsFileLocation, userInstruction, assistantId, model)
+        Catch ex As Exception
+            failure = ex
+        End Try
+        Await DeleteUploadedFileAsync(fileId)
+        If failure IsNot Nothing Then System.Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(failure).Throw()
         Dim baseName = Path.GetFileNameWithoutExtension(pdfPath)
         Return SaveJsonOutputs(baseName, raw)
+    End Function
+
+    Private Async Function DeleteUploadedFileAsync(fileId As String) As Task
+        Try
+            Using resp = Await _http.DeleteAsync("https://api.openai.com/v1/files/" & Uri.EscapeDataString(fileId))
+            End Using
+        Catch ex As HttpRequestException
+        End Try
     End Function
 
     Public Async Function UploadPdfAsync(pdfPath As String) As Task(Of String)
