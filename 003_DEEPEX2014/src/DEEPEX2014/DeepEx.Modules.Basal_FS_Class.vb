@@ -132,10 +132,10 @@ Partial Module MOD_BasalFS
             A(i) = ST.SETTL_xy(i).X  'copy X array
             B(i) = ST.SETTL_xy(i).Y
         Next i
-        k = STR.SETTL_xy.GetUpperBound(0)
+        k = LTIP
 
         'right side
-        For j = 0 To k
+        For j = 0 To STR.SETTL_xy.GetUpperBound(0)
             y1 = STR.SETTL_xy(j).X
             For i = 0 To LTIP
                 ' Only exactly equal X values are merged. Nearly equal values stay as separate
@@ -231,8 +231,9 @@ jdo2:
             Next j
             If i < A.GetUpperBound(0) And (i > 0) Then
                 For j = 0 To STR.SETTL_xy.GetUpperBound(0) - 1
-                    ' This picks up only an STR segment whose X decreases from j to j+1.
-                    If STR.SETTL_xy(j).X > y1 And STR.SETTL_xy(j + 1).X < y1 Then
+                    ' STR's X runs either way: up from the FE sampling, down from the wall on the
+                    ' conventional profile.
+                    If (STR.SETTL_xy(j).X < y1 And STR.SETTL_xy(j + 1).X > y1) Or (STR.SETTL_xy(j).X > y1 And STR.SETTL_xy(j + 1).X < y1) Then
                         v1 = FIND_VALinBetweenX(A(i), STR.SETTL_xy(j).X, STR.SETTL_dv(j), STR.SETTL_xy(j + 1).X, STR.SETTL_dv(j + 1))
                         B(i) += v1
                     End If
@@ -253,7 +254,7 @@ jdo2:
         ReDim Preserve ST.SETTL_dv(k), STR.SETTL_dv(k)
         ReDim Preserve ST.SETTL_dH(k), STR.SETTL_dH(k)  'increments are 0 (H=0 flat profile)
 
-        STR.SETTL_Max = 0 : ST.SETTL_Min = 0
+        ST.SETTL_Max = 0 : STR.SETTL_Max = 0 : ST.SETTL_Min = 0
         For i = 0 To k
             ST.SETTL_xy(i).X = A(i) : ST.SETTL_xy(i).Y = y_max          'left known
             STR.SETTL_xy(i).X = A(i) : STR.SETTL_xy(i).Y = y_max        'right known
