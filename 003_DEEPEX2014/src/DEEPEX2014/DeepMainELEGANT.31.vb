@@ -93,6 +93,7 @@ Partial Public Class DeepMainElegant
                 Call Add_Frame3D_ViewTab()
             End If
         Catch ex As Exception
+            Call MsgBox(ex.Message, MsgBoxStyle.Exclamation, MyProgName)
         End Try
         ' This runs even after a cancelled or failed wizard.
         refreshViews()
@@ -207,6 +208,7 @@ Partial Public Class DeepMainElegant
         Try
             Dim f As New FRM_ChangeCommand(0, nDesignSection, Project3D.DesignSections(nDesignSection).StageCur, -1)
         Catch ex As Exception
+            Call MsgBox(ex.Message, MsgBoxStyle.Exclamation, MyProgName)
         End Try
         refreshViews()
         Me.Invalidate()
