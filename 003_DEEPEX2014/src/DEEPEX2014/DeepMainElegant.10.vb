@@ -212,7 +212,7 @@ Namespace DEEPEX2014
                                 Next i
                                 ReDim Preserve Project3D.DesignSections(B - 1)
                                 LST_Sections.SelectedIndices.Clear()
-                                LST_Sections.SelectedIndices.Add(Math.Min(B - 1, nDesignSection))
+                                LST_Sections.SelectedIndices.Add(Math.Min(B - 1, e))
                                 Project3D_Deep.DeleteDesignSection(N0, Project3D.WallPerimeters, Project3D)
                             End If
                             Try
