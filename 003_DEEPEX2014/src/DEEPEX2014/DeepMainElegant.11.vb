@@ -241,6 +241,10 @@ Partial Public Class DeepMainElegant
 
                     End If
 
+                Case "WEL", "MATCHANGE", "SOILCHANGE"
+                    STAGE_TEXT_Unchecked = TR.SelectedNode.Text
+                    [iS] = TR.SelectedNode.ImageIndex
+
                 Case Else
             End Select
 
