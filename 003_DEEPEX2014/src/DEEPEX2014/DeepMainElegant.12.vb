@@ -163,6 +163,11 @@ Partial Public Class DeepMainElegant
 
                                             End Try
                                         End If
+                                        Try
+                                            amigofrm.Dispose()
+                                        Catch ex As Exception
+
+                                        End Try
                                     End If
                                 Case 5
                                     If Ns.GetUpperBound(0) > 2 Then
@@ -390,6 +395,7 @@ Partial Public Class DeepMainElegant
                             Dim amigoLR As New FRM_Footing_OLD(1, Ns(1), Project3D.GeneralInfo.UnitSystem,
                                                            Project3D.DesignSections(nDesignSection).StageCur, False, 0, 0, 0, nDesignSection, False)
                             Try
+                                amigoLR.Dispose()
                             Catch ex As Exception
 
                             End Try
@@ -436,7 +442,7 @@ Partial Public Class DeepMainElegant
                                     If Ns.GetUpperBound(0) > 1 Then
                                         Dim amigofrmPointL As New FRM_3DPointLoads(Ns(2), Project3D.DesignSections(nDesignSection).GetNumberOfStages)
                                     Else
-                                        Dim amigofrmPointL As New FRM_3DPointLoads(Ns(2), Project3D.DesignSections(nDesignSection).GetNumberOfStages)
+                                        Dim amigofrmPointL As New FRM_3DPointLoads(-1, Project3D.DesignSections(nDesignSection).GetNumberOfStages)
                                     End If
 
                                     Update_TreeALL(TREE_ALL, False, 20, True)
@@ -444,7 +450,7 @@ Partial Public Class DeepMainElegant
                                     If Ns.GetUpperBound(0) > 1 Then
                                         Dim amigofrmVehic As New FRM_Vehicles(Ns(2), Project3D.DesignSections(nDesignSection).GetNumberOfStages)
                                     Else
-                                        Dim amigofrmVehic As New FRM_Vehicles(Ns(2), Project3D.DesignSections(nDesignSection).GetNumberOfStages)
+                                        Dim amigofrmVehic As New FRM_Vehicles(-1, Project3D.DesignSections(nDesignSection).GetNumberOfStages)
                                     End If
 
                                     Update_TreeALL(TREE_ALL, False, 21, True)
