@@ -79,7 +79,7 @@ Partial Public Class DeepMainElegant
                                                     ' The index comes from the node's Tag, not from
                                                     ' Ns(4), so the order in the tree may differ from
                                                     ' the order in WallElements.
-                                                    ThisIndex = CInt(TREE_ALL.Nodes(Ns(0)).Nodes(ds).Nodes(Ns(2)).Nodes(Ns(3)).Nodes(Ns(4)).Tag)
+                                                    ThisIndex = CInt(TREE_ALL.Nodes(Ns(0)).Nodes(Ns(1)).Nodes(Ns(2)).Nodes(Ns(3)).Nodes(Ns(4)).Tag)
                                                     ' Only Yes deletes. No and Cancel both fall through
                                                     ' to the tree rebuild with nothing removed.
                                                     If MsgBox(Reports.lstr(5017), MsgBoxStyle.YesNoCancel, Reports.lstr(5018)) = MsgBoxResult.Yes Then
@@ -100,7 +100,7 @@ Partial Public Class DeepMainElegant
                                             Try
                                                 If Ns(4) >= 0 Then
                                                     i = Math.Max(Project3D.DesignSections(ds).StageCur, 0)
-                                                    ThisIndex = CInt(TREE_ALL.Nodes(Ns(0)).Nodes(ds).Nodes(Ns(2)).Nodes(Ns(3)).Nodes(Ns(4)).Tag)
+                                                    ThisIndex = CInt(TREE_ALL.Nodes(Ns(0)).Nodes(Ns(1)).Nodes(Ns(2)).Nodes(Ns(3)).Nodes(Ns(4)).Tag)
                                                     Project3D.DesignSections(ds).WallElements(ThisIndex).IsActive(i) = True
                                                     ExamineAllLinks(ds, Project3D.DesignSections)
                                                 End If
@@ -112,7 +112,7 @@ Partial Public Class DeepMainElegant
                                             Try
                                                 If Ns(4) >= 0 Then
                                                     i = Math.Max(Project3D.DesignSections(ds).StageCur, 0)
-                                                    ThisIndex = CInt(TREE_ALL.Nodes(Ns(0)).Nodes(ds).Nodes(Ns(2)).Nodes(Ns(3)).Nodes(Ns(4)).Tag)
+                                                    ThisIndex = CInt(TREE_ALL.Nodes(Ns(0)).Nodes(Ns(1)).Nodes(Ns(2)).Nodes(Ns(3)).Nodes(Ns(4)).Tag)
                                                     Project3D.DesignSections(ds).WallElements(ThisIndex).IsActive(i) = False
                                                     ExamineAllLinks(ds, Project3D.DesignSections)
                                                 End If
@@ -200,16 +200,15 @@ Partial Public Class DeepMainElegant
                                                 ' Reached when any step above throws, for example
                                                 ' when Ns has no fourth level or Ns(3) is past the
                                                 ' end of Supports. A fixity is then added at the
-                                                ' same point. i goes from -1 to 0, so the form below
-                                                ' gets index 0, which is the new fixity only when
-                                                ' Supports was empty.
+                                                ' same point. i is then set to the last index of
+                                                ' Supports, which is the new fixity.
                                                 i = -1
                                                 useless = True
                                                 Xs = Project3D.DesignSections(ds).Staging(0).MyWall.X + Project3D.DesignSections(ds).GetWallSection(0, Project3D).GetSectionWidth()
                                                 Ws = Project3D.DesignSections(ds).Staging(0).MyWall.Top - Project3D.DesignSections(ds).Staging(0).MyWall.L / 2.0
                                                 Try
                                                     DeepCommandCenter.AddNewFixity(Project3D, Project3D.DesignSections(ds).Supports, Xs, Ws, ds, Project3D.DesignSections(ds).StageCur, 0, Project3D.DesignSections(ds))
-                                                    i = i + 1
+                                                    i = Project3D.DesignSections(ds).Supports.Count - 1
                                                 Catch ex2 As Exception
 
                                                 End Try
@@ -335,7 +334,7 @@ Partial Public Class DeepMainElegant
                                             X1 = 0.5 * (Project3D.DesignSections(ds).ProjectInfo.Left + Project3D.DesignSections(ds).Staging(0).MyWall.X)
                                             Y1 = Project3D.DesignSections(ds).Staging(0).MyWall.Top
 
-                                            AddNewSurfaceLineLoad(Project3D.DesignSections(Ns(0)).LineLoads, useless, X1, Y1, 1.0, 0.0, ds, Project3D)
+                                            AddNewSurfaceLineLoad(Project3D.DesignSections(ds).LineLoads, useless, X1, Y1, 1.0, 0.0, ds, Project3D)
 
                                             i = Project3D.DesignSections(ds).LineLoads.Count - 1
                                             ExamineAllLinks(ds, Project3D.DesignSections)
@@ -346,7 +345,7 @@ Partial Public Class DeepMainElegant
                                         ' not rebuilt here. The view refresh at the end still
                                         ' runs.
                                         If i >= 0 Then
-                                            Dim LineLoadFrm As New FRM_EditLineLoad(i, Project3D.DesignSections(ds).StageCur, Ns(0))
+                                            Dim LineLoadFrm As New FRM_EditLineLoad(i, Project3D.DesignSections(ds).StageCur, ds)
 
                                             Try
                                                 LineLoadFrm.Dispose()
