@@ -64,6 +64,7 @@ Partial Public Class DeepMainElegant
                     FileTessStr = LineInput(6)
                     BeginOpen = BeginOpen & FileTessStr & vbNewLine
                 Loop
+                FileClose(6)
                 FileSize = BeginOpen.Length - 1
                 Dim MyTempString As String = ""
                 IthOpen = 0
@@ -90,6 +91,7 @@ Partial Public Class DeepMainElegant
                     MyMsg = MyMsg & lstr(5294)
                     TempResult = MsgBox(MyMsg, 4, lstr(5295)) 'File may be corrupt. Continue opening with existing data?
                     If TempResult = vbNo Then
+                        UpdateVariousItemsAndTabs(False)
                         Return False
                     End If
                 End If    'ActuallVers>Myversion Then
@@ -200,7 +202,7 @@ Partial Public Class DeepMainElegant
 
     ''' <summary>
     ''' Loads another project file and merges its design sections into Project3D, prefixing each
-    ''' section name. Any exception is swallowed, so a file that fails to load is skipped silently.
+    ''' section name. On any exception the error is shown, the tabs are refreshed and the file is skipped.
     ''' </summary>
     Private Sub ImportFile2Dsections(ByVal MyFileToOpen As String, ByRef addDSname As String)
         Dim isCalc() As Boolean
@@ -223,7 +225,12 @@ Partial Public Class DeepMainElegant
                 End Try
             End If
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "Error!", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Try
+                UpdateVariousItemsAndTabs()
+            Catch ex2 As Exception
 
+            End Try
         End Try
     End Sub
 
