@@ -37,6 +37,7 @@ Partial Public Class DeepMainElegant
         Dim Summary As Boolean = False
         Dim ShowSummary As Boolean = Show_AnalysisSummary
         Dim UpperBoundSections As Integer
+        Dim SectionDebug As ScratchWriter = Nothing
 
         ' This flag stays True for the whole run and is cleared only at the end, after DONEX.
         ' Every exit path passes through there.
@@ -108,13 +109,14 @@ Partial Public Class DeepMainElegant
                 End If
 
                 TXT_Anal_PRG.Text = "Start new analysis: " _
-                                        & Today.TimeOfDay.ToString() & vbNewLine
+                                        & Now.TimeOfDay.ToString() & vbNewLine
 
 
                 For nStart = 0 To Project3D.DesignSections.GetUpperBound(0)
 
                     Dim Debug As New ScratchWriter
                     Debug.StartFile(nStart)
+                    SectionDebug = Debug
 
                     CalculationLog = "Analysis started " _
                                     & Now.TimeOfDay.ToString & vbNewLine
@@ -224,6 +226,7 @@ Partial Public Class DeepMainElegant
                     ' Each section's ScratchWriter is started with the section index and closed at
                     ' the end of that iteration.
                     Debug.CloseFile()
+                    SectionDebug = Nothing
 
                     If Not RunInSilentMode Then Update_TXTbox(TXT_CalgMSG, CalculationLog)
 
@@ -306,7 +309,7 @@ Partial Public Class DeepMainElegant
                                                                         False)
 
                                     If Project3D.DesignSections(nStart).UseConventional Then
-                                        ProgressBarBase = ((nStart + 1) * Project3D.DesignSections(nStart).GetNumberOfStages + 1) * (Project3D.DesignSections(nStart).GetNumberOfWalls + 1)
+                                        ProgressBarBase += (Project3D.DesignSections(nStart).GetNumberOfStages + 1) * (Project3D.DesignSections(nStart).GetNumberOfWalls + 1)
                                     End If
 
                                     If Project3D.DesignSections(nStart).UseSprings Then
@@ -332,6 +335,7 @@ Partial Public Class DeepMainElegant
                     End If
 
                 Catch ex As Exception
+                    Throw
                 End Try
 
 
@@ -344,6 +348,7 @@ Partial Public Class DeepMainElegant
 
                 Dim Debug As New ScratchWriter
                 Debug.StartFile(nStart)
+                SectionDebug = Debug
 
 
                 CalculationLog = "Analysis started " _
@@ -360,6 +365,7 @@ Partial Public Class DeepMainElegant
                 If Debug IsNot Nothing Then Debug.WriteMSG(CalculationLog)
 
                 Debug.CloseFile()
+                SectionDebug = Nothing
 
                 If Not RunInSilentMode Then Update_TXTbox(TXT_CalgMSG, CalculationLog)
 
@@ -454,6 +460,7 @@ Partial Public Class DeepMainElegant
                 Update_TXTbox(TXT_CalgMSG, CalculationLog)
 
             Catch ex As Exception
+                Update_TXTbox(TXT_CalgMSG, ex.Message & vbNewLine)
             End Try
 
 getout:
@@ -461,6 +468,8 @@ getout:
         Catch ex As Exception
             ' nStart identifies the section being processed when the error was raised. In the
             ' single-section path this is nDesignSection.
+            nStart = Min(nStart, Project3D.DesignSections.GetUpperBound(0))
+            If SectionDebug IsNot Nothing Then SectionDebug.CloseFile()
             MsgBox(ex.ToString, 0, Reports.lstr(5081) & CStr(nStart))
 
             CalculationLog &= Reports.lstr(5082) & nStart & ": " & Project3D.DesignSections(nStart).Name & vbNewLine
