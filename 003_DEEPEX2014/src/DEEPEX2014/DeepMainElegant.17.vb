@@ -266,7 +266,7 @@ Partial Public Class DeepMainElegant
 
 
                                 If Not RunInSilentMode Then
-                                    TXT_Anal_PRG.Text = "*************************************************" & TXT_Anal_PRG.Text & vbNewLine
+                                    TXT_Anal_PRG.Text = TXT_Anal_PRG.Text & "*************************************************" & vbNewLine
                                     TXT_Anal_PRG.Text = TXT_Anal_PRG.Text & "Analyze Design Section: " & nStart & ": " & Project3D.DesignSections(nStart).Name & vbNewLine
                                     TXT_Anal_PRG.Invalidate()
                                     TXT_Anal_PRG.Refresh()

@@ -24,7 +24,7 @@ Partial Public Class DeepMainElegant
                 MyScratch.WriteMSG(CalcMsg)
             End If
             If Not RunInSilentMode Then
-                TXT_Anal_PRG.Text = "*************************************************" & TXT_Anal_PRG.Text & vbCrLf
+                TXT_Anal_PRG.Text = TXT_Anal_PRG.Text & "*************************************************" & vbCrLf
                 TXT_Anal_PRG.Text = TXT_Anal_PRG.Text & vbCrLf & "Analyze Design Section: " & i & ": " & Project3D.DesignSections(i).Name & vbCrLf
                 TXT_Anal_PRG.Invalidate()
                 TXT_Anal_PRG.Refresh()
@@ -96,8 +96,8 @@ Partial Public Class DeepMainElegant
                         TXT_Anal_PRG.Text = TXT_Anal_PRG.Text & "END DESIGN SECTION " & i & ": " & Project3D.DesignSections(i).Name & "*************************************************" & vbCrLf & vbCrLf
                         TXT_Anal_PRG.Invalidate()
                         TXT_Anal_PRG.Refresh()
-                        CalcMsg = CalcMsg & "End Design Section: " & i & ": " & Project3D.DesignSections(i).Name & vbCrLf
-                        CalcMsg = "*************************************************" & vbCrLf
+                        CalcMsg = "End Design Section: " & i & ": " & Project3D.DesignSections(i).Name & vbCrLf
+                        CalcMsg &= "*************************************************" & vbCrLf
                         If Not RunInSilentMode Then Update_TXTbox(TXT_CalgMSG, CalcMsg)
                     End If
                 End If
@@ -354,8 +354,8 @@ Partial Public Class DeepMainElegant
             End If
         Catch ex1 As Exception
             MsgBox(ex1.ToString, MsgBoxStyle.OkOnly, lstr(5081))
-            CalcMsg = CalcMsg & lstr(5082) & ": " & Project3D.DesignSections(0).Name & vbCrLf
-            CalcMsg = lstr(5083) & vbCrLf
+            CalcMsg = lstr(5082) & ": " & Project3D.DesignSections(0).Name & vbCrLf
+            CalcMsg &= lstr(5083) & vbCrLf
             Update_TXTbox(TXT_CalgMSG, CalcMsg)
             ' This line only runs when updating the results view fails.
             CalculationPhase = 1
