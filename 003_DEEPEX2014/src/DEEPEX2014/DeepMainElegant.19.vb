@@ -11,6 +11,7 @@ Partial Public Class DeepMainElegant : Inherits Form
 #Region "Analyze"
     Public iDSTHREAD As Integer
     Public checkNHenvelopes As Boolean
+    Private iDSTHREADRead As New System.Threading.AutoResetEvent(False)
 
     ''' <summary>
     ''' Conventional sections (UseFE False) are analyzed first: one on this thread, the rest on
@@ -111,14 +112,17 @@ Partial Public Class DeepMainElegant : Inherits Form
                         nSech = nDeepDSs(iTh)
                         msg = "Analysis started " & Now.TimeOfDay.ToString & vbCrLf
                         msg = msg & "For file " & MyProjectFilename & vbCrLf
-                        ' A section rejected by PrepWorkForThreading gets no thread, but its index
-                        ' stays in ToBeCalculatedDS.
+                        ' A section rejected by PrepWorkForThreading gets no thread, and its index
+                        ' is removed from ToBeCalculatedDS.
                         If PrepWorkForThreading(iReset, NDELETED, nSech, Deleted, titleSS) Then
                             ' The worker reads its section from iDSTHREAD, which
                             ' PrepWorkForThreading sets just before each Start.
                             threads(iTh) = New System.Threading.Thread(AddressOf CalculateForThread)
                             threads(iTh).Priority = System.Threading.ThreadPriority.Highest
                             threads(iTh).Start()
+                            iDSTHREADRead.WaitOne()
+                        Else
+                            DeepCalculator.ToBeCalculatedDS.Remove(nSech)
                         End If
                         If RunInSilentMode = False Then Update_TXTbox(TXT_CalgMSG, msg)
                     Next
@@ -217,6 +221,7 @@ Partial Public Class DeepMainElegant : Inherits Form
 
         'perform the steps to run stiffmKmethod
         Dim iDS As Integer = Me.iDSTHREAD
+        iDSTHREADRead.Set()
         Dim nRunsDS As Integer
         Dim dwa As New ScratchWriter()
         dwa.DestinationFile = ScratchWriter.CommonDestinationFolder
@@ -236,8 +241,9 @@ Partial Public Class DeepMainElegant : Inherits Form
             ' Exceptions are caught so that the Remove below still runs; otherwise the waiting
             ' loop would keep this index listed.
             MsgBox(ex.ToString, , MyProgName & ":  Multithread error ds " & CStr(iDS))
+        Finally
+            dwa.CloseFile()
         End Try
-        dwa.CloseFile()
         ' Removing the index is the only completion signal CheckForThreadCalcsToFinish sees.
         DeepCalculator.ToBeCalculatedDS.Remove(iDS)
 
