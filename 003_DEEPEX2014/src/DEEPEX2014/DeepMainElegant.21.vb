@@ -898,7 +898,7 @@ Partial Public Class DeepMainElegant
 
                         RTXT_EQ_B.Enabled = False
                         CHK_EQ_FromHexc.Enabled = True
-                        RibbonGroupPanel_EQ4.Enabled = True
+                        If S.EQ_Use = True Then RibbonGroupPanel_EQ4.Enabled = True
                     Case 5
                         If LangNumber = 1 Then
                             strText = "MO"
