@@ -181,13 +181,16 @@ Partial Public Class DeepMainElegant
         ' they had when the error hit.
         On Error Resume Next
 
+        Dim StageCalculated As Boolean = False
         If DS.UseSprings Then
-            If DS.Staging(0).S(iST).SpringIsCalculated Then
+            StageCalculated = DS.Staging(0).S(iST).SpringIsCalculated
+            If StageCalculated Then
                 ResultsAvailable = True
                 ShearStrength_Available = True
             End If
         Else
-            If DS.Staging(0).S(iST).IsCalculated Then
+            StageCalculated = DS.Staging(0).S(iST).IsCalculated
+            If StageCalculated Then
                 ResultsAvailable = True
             End If
         End If
@@ -201,7 +204,9 @@ Partial Public Class DeepMainElegant
 
         ' FE results turn on shear strength and FE output and switch off the flow net group.
         If DS.UseFE Then
-            If DS.Staging(0).S(iST).FEM_IsCalculated Or DS.Staging(0).S(iST).FEM_ResultsAvailable Then
+            Dim FEMcalculated As Boolean = False
+            FEMcalculated = DS.Staging(0).S(iST).FEM_IsCalculated Or DS.Staging(0).S(iST).FEM_ResultsAvailable
+            If FEMcalculated Then
                 ResultsAvailable = True
                 ShearStrength_Available = True
                 FEMrelatedOutput = True
@@ -245,7 +250,9 @@ Partial Public Class DeepMainElegant
         RibbonGroupPanel46.Enabled = True 'Debug Calculate
         ' Cost output needs both general results and a calculated cost for this stage.
         If ResultsAvailable Then
-            If DS.Staging(0).S(iST).CostIsCalculated Then
+            Dim CostCalculated As Boolean = False
+            CostCalculated = DS.Staging(0).S(iST).CostIsCalculated
+            If CostCalculated Then
                 RBTN_Results_Cost.Enabled = True
             Else
                 RBTN_Results_Cost.Enabled = False
@@ -445,6 +452,7 @@ Partial Public Class DeepMainElegant
             val = RTXT_Water_Center.Value
 
             If Project3D.DesignSections(nSel).Water(0, nst).Zexc = val Then Return
+            If CHK_UseWall.Items.Count <= 1 Then Return
             MyBackUp.BackUpProject(Project3D, 1, DesignSection.ListOfLinkedDS(Project3D.DesignSections, nSel))
 
             ' With a single wall, no level is written.
