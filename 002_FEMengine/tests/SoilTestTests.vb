@@ -77,6 +77,20 @@ Public Class SoilTestTests
         Assert.Equal(1.3828, law.CalcQ(s), 4)
     End Sub
 
+    ''' ExponentialOpt (E 20000 at 100 kPa, c = 10, phi = 30, psi = 0) given an initial stress beyond
+    ''' failure whose in-plane normal stresses are equal (Sxx = Syy = -10, Szz = -100): the stress
+    ''' returns to the surface, (s1 - s3) + (s1 + s3) sin(phi) = 2 c cos(phi), with Sxx and Syy still
+    ''' equal and no shear.
+    <Fact>
+    Public Sub ExponentialEqualInPlaneStressesReturnWithoutShear()
+        Dim law As New ExponentialOpt(1, 20000, 0.5, 100, 60000, 0.3, 10, Math.PI / 6, 0, 0)
+        law.imposeStressStatePlainStrain(-10, -10, -100, 0)
+        Dim s() As Double = law.getStress()
+        Assert.Equal(s(0), s(1), 6)
+        Assert.Equal(0, s(2), 6)
+        Assert.Equal(2 * 10 * Math.Cos(Math.PI / 6), (s(0) - s(3)) + (s(0) + s(3)) * 0.5, 4)
+    End Sub
+
     ''' The window's DM04 triaxial example (Main.ExampleDM04): a drained triaxial test on loose sand from 100 kPa.
     ''' The deviator rises while the sample contracts, up to the critical state: q = M p (M = 1.25,
     ''' p = 100 + q/3) and the void ratio on the critical line ec = 0.934 - 0.019 (p/pat)^0.7.
