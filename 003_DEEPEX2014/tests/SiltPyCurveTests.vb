@@ -22,4 +22,19 @@ Public Class SiltPyCurveTests
         Assert.InRange(SiltRult(0) / sandR, 0.99, 1.01)
         Assert.True(SiltRult(20) > SiltRult(0) * 1.1)
     End Sub
+
+    <Fact>
+    Public Sub CyclicMatlockClayAboveTransitionDepthKeepsDepthScaledResidual()
+        ' Clay cu 20, 18 unit weight, J 0.5, pile D 0.6: transition depth 6 cu D / (gb D + cu J)
+        ' = 72 / 20.8 = 3.46. At depth 1 the cyclic residual is 0.72 x 1 / 3.46 of Pult, not the
+        ' 0.1 floor.
+        Dim clay As New ClayMatlock
+        clay.inputClayMatlock(10, 0, -10, 20, 0, 18, 0.5, 0.01, True)
+        Dim Pfem() As Object = Nothing, Ufem() As Object = Nothing
+        clay.MaterialRecorderDeepFEM(Pfem, Ufem, 1, -1.0, 0.6, 1, 0)
+        Dim pult As Double = clay.Pu(-1.0, 0.6, 0)
+        Dim Uo As Double = 6 * 20 * 0.6 / (18 * 0.6 + 20 * 0.5)
+
+        Assert.InRange(CDbl(Pfem(15)) / (0.72 / Uo * pult), 0.999, 1.001)
+    End Sub
 End Class
