@@ -333,4 +333,36 @@ Public Class FEModel3DTests
         Assert.Equal({"equalDof 3 1 2"}, Lines(Sub(w) F.springlist(0).recordstage(w)))
         Assert.Equal({"NodeToNodeSpringRot 1 4 0 0 8000000"}, Lines(Sub(w) F.springlist(1).record(w)))
     End Sub
+
+    <Fact>
+    Public Sub WaleBeamMomentInsideATriangularLoadFollowsTheLoadLength()
+        ' Simply supported beam, L = 3, load rising from 0 to 6 (passed as -6, as the wale analyses
+        ' do): R_i = 3, so at x = 1.5 the shear is 3 - 2.25 = 0.75 and the moment
+        ' 3 x 1.5 - 6 x 1.5^3 / (6 x 3) = 3.375.
+        Dim F As New FEManalysis
+        F.AddNewNode(0, 0, 1) : F.AddNewNode(3, 0, 2)
+        F.FixNode(1, True, True, False) : F.FixNode(2, False, True, False)
+        F.AddNewElements(1, 1, 2, 0.01, 200000000.0, 0.0001, False, False)
+        F.elementlist(0).inputDistributedLoad(0, 3, 0, -6)
+        F.solve()
+        Dim NQM = CType(F.elementlist(0).GetNQM(1.5), Single(,))
+        Assert.Equal(0.75, Math.Abs(NQM(2, 1)), 3)
+        Assert.Equal(3.375, Math.Abs(NQM(3, 1)), 3)
+    End Sub
+
+    <Fact>
+    Public Sub WaleBeamWithAReleasedEndCarriesAPointLoadAsAPinnedEnd()
+        ' Two spans of 2 on pins, the first released at node 1, 16 at its midspan. Span 1 is
+        ' pinned-fixed (end moment 3PL/16 = 6), both spans are 3EI/L stiff at node 2, so the
+        ' support moment is 3 and the first span's moment under the load is 13PL/64 = 6.5.
+        Dim F As New FEManalysis
+        F.AddNewNode(0, 0, 1) : F.AddNewNode(2, 0, 2) : F.AddNewNode(4, 0, 3)
+        F.FixNode(1, True, True, True) : F.FixNode(2, True, True, False) : F.FixNode(3, True, True, False)
+        F.AddNewElements(1, 1, 2, 0.01, 200000000.0, 0.0001, True, False)
+        F.AddNewElements(2, 2, 3, 0.01, 200000000.0, 0.0001, False, False)
+        F.elementlist(0).inputPointLoad(1, -16)
+        F.solve()
+        Assert.Equal(6.5, Math.Abs(CType(F.elementlist(0).GetNQM(1), Single(,))(3, 1)), 3)
+        Assert.Equal(3.0, Math.Abs(CType(F.elementlist(0).GetNQM(2), Single(,))(3, 1)), 3)
+    End Sub
 End Class
