@@ -325,6 +325,31 @@ Public Class FormsTests
     End Sub
 
     <Fact>
+    Public Sub ReactionLabelsShowTheSupportForcesPerSpacing()
+        ' encapDesignSection's pressure view: sup.renderSupportReactions(prj, Me, indx, False, cutOfPosX, False),
+        ' arrows of one length (proportional arrows off, the default), labels |FxST| / S = 120 / 2 = 60 and
+        ' |FxEND| / S = 80 / 2 = 40
+        Dim sup As New MOD_Supports.Support With {.Type = 0, .IsActive = {True}, .FxST = {120.0}, .FxEND = {-80.0}, .S = 2, .WallIndexEnd = 1}
+        Dim P As New CalnotoCad.classProject("view 1")
+        Dim EDS As New CalnotoCad.encapDesignSection(New MOD_DesignSectionClass.DesignSection, Nothing)
+        Dim B = New CalnotoCad.encapSupport(sup).renderSupportReactions(P, EDS, 0, False, 0, False)
+        Dim labels = B.entities.OfType(Of CalnotoCad.sTextType).Select(Function(t) t.text.Split(" "c)(0)).ToArray
+        Assert.Equal({String.Format("{0:0.00}", 60.0), String.Format("{0:0.00}", 40.0)}, labels)
+    End Sub
+
+    <Fact>
+    Public Sub LayerMarkedOffInALayerFileIsImportedOff()
+        ' FRM_DXFsettings' Import: New classEntitiesCollection, importLayersFromFileToCollection(file); the
+        ' state column holds ON or OFF, as the Export writes it (sLayerClass.toString)
+        Dim f = IO.Path.GetTempFileName
+        IO.File.WriteAllText(f, "# layers" & vbLf & "A, A, 1, Continuous, ON, 0" & vbLf & "B, B, 2, Continuous, OFF, 0" & vbLf)
+        Dim L = New CalnotoCad.classEntitiesCollection().importLayersFromFileToCollection(f)
+        IO.File.Delete(f)
+        Assert.True(CType(L("A"), CalnotoCad.sLayerClass).isLayerON)
+        Assert.False(CType(L("B"), CalnotoCad.sLayerClass).isLayerON)
+    End Sub
+
+    <Fact>
     Public Sub DxfTemplatePickedIsSetUpAndUsedByTheOpenTab()
         ' FRM_DXFview: init with the four drawing projects and the open tab, ShowDialog; the settings are read after
         Dim folder = Environment.GetFolderPath(Environment.SpecialFolder.Personal) & "\" & TemporaryFilesDirectory & "DXFtemplates"   ' GetDeepEXDocumentsFolder
