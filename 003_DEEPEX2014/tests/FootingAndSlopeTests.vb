@@ -216,4 +216,16 @@ Public Class FootingAndSlopeTests
         Assert.True(ST.FS_BasalIsCalculated)
         Assert.InRange(ST.FS_BasalStability, 1.8, 2.2)
     End Sub
+
+    <Fact>
+    Public Sub SurfacePointMovesDownAVerticalCutFace()
+        ' Ground from (-50, 10) to the top of a vertical face at x = 0, down to (0, 0), then to
+        ' (50, 0). A point 4 down the face, moved 1 along the ground, ends 5 down it: (0, 5).
+        Dim S As New SlidingSurface
+        Dim Xg() As Double = {-50, 0, 0, 50}, Zg() As Double = {10, 10, 0, 0}
+        Dim P As New Dpoint With {.X = 0, .Y = 6}
+        Assert.True(S.AUTO_MovePointAlongSurfaceLine(P, Xg, Zg, 1.0))
+        Assert.Equal(0.0, P.X, 9)
+        Assert.Equal(5.0, P.Y, 9)
+    End Sub
 End Class
