@@ -63,4 +63,38 @@ Public Class TunnelSettlementTests
         Assert.InRange(ST.SETTL_dv(1), 0.00199, 0.00201)
         Assert.InRange(ST.SETTL_Max, 0.00699, 0.00701)
     End Sub
+
+    <Fact>
+    Public Sub LeftAndRightWallTroughsAddUpBetweenTheWalls()
+        'Left wall: 7 points x = 1, 4 .. 19, dv 0.01; right wall: 3 points x = 2, 11, 19, dv 0.02, in
+        'either order (FE samples run up, the conventional trough runs down from the wall).
+        'Combined: 9 points 1, 2, 4, 7, 10, 11, 13, 16, 19; 0.01 at x = 1 (an end point gets no
+        'interpolated share), 0.03 elsewhere; the maximum 0.03 replaces the earlier 0.5.
+        For Each xr In {({2.0, 11.0, 19.0}), ({19.0, 11.0, 2.0})}
+            Dim ST As New Stage With {.SETTL_Calc = True, .SETTL_Calculated = True, .SETTL_Max = 0.5}
+            ST.SurfaceL = {New Dpoint With {.X = -20, .Y = -5}, New Dpoint With {.X = 0, .Y = -5}}
+            ST.SurfaceR = {New Dpoint With {.X = 1, .Y = 0}, New Dpoint With {.X = 20, .Y = 0}}
+            ST.SETTL_xy = (From x In {1.0, 4, 7, 10, 13, 16, 19} Select New Dpoint With {.X = x}).ToArray()
+            ST.SETTL_dv = Enumerable.Repeat(0.01, 7).ToArray()
+            Dim STR As New Stage With {.SETTL_Calc = True, .SETTL_Calculated = True}
+            STR.SurfaceL = {New Dpoint With {.X = 0, .Y = 0}, New Dpoint With {.X = 20, .Y = 0}}
+            STR.SurfaceR = {New Dpoint With {.X = 21, .Y = -5}, New Dpoint With {.X = 40, .Y = -5}}
+            STR.SETTL_xy = (From x In xr Select New Dpoint With {.X = x}).ToArray()
+            STR.SETTL_dv = {0.02, 0.02, 0.02}
+            Dim DS As New DesignSection
+            For Each S In {ST, STR}
+                DS.Staging.Add(New StageHolder)
+                DS.Staging(DS.Staging.Count - 1).S.Add(S)
+            Next
+
+            Combine_Settlements_DS(DS, False)
+
+            Assert.Equal({1.0, 2, 4, 7, 10, 11, 13, 16, 19}, ST.SETTL_xy.Select(Function(p) p.X))
+            Assert.InRange(ST.SETTL_dv(0), 0.00999, 0.01001)
+            For i = 1 To 8
+                Assert.InRange(ST.SETTL_dv(i), 0.02999, 0.03001)
+            Next
+            Assert.InRange(ST.SETTL_Max, 0.02999, 0.03001)
+        Next
+    End Sub
 End Class
