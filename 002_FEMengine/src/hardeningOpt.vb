@@ -252,16 +252,8 @@ Public Class hardeningOpt
         If IgnoreHardening = False Then
             ' ******** inits for stage 0
             Dim phimob As Double
-            ' This is the mobilised sin(phi) of the last committed stress. The 1e-7 keeps the
-            ' denominator non-zero for co = 0 and a stress-free state.
-            Dim stp(2) As Double
-            Dim stproj(2, 1) As Double
-            Dim strep As Boolean
-            spec2D(stot(0), stot(1), stot(2), stp, stproj, strep)
-            stp(2) = stot(3)
-            Dim stmax As Double = Math.Max(stp(0), Math.Max(stp(1), stp(2)))
-            Dim stmin As Double = Math.Min(stp(0), Math.Min(stp(1), stp(2)))
-            phimob = (stmax - stmin) * sinphi / (-sinphi * (stmax + stmin) + 2 * co * cosphi + 0.0000001)
+            ' This is the mobilised sin(phi) of the last committed stress.
+            phimob = CommittedSinPhiMob()
             Dim sinphimob As Double
             ' This is the constant-volume friction sine, from Rowe's stress–dilatancy relation
             ' applied to phi and psi.
@@ -702,14 +694,7 @@ finish:
         strp(1) = q
         strp(2) = r
         Dim sinpsiEl, phimob As Double
-        Dim stp(2) As Double
-        Dim stproj(2, 1) As Double
-        Dim strep As Boolean
-        spec2D(stot(0), stot(1), stot(2), stp, stproj, strep)
-        stp(2) = stot(3)
-        Dim stmax As Double = Math.Max(stp(0), Math.Max(stp(1), stp(2)))
-        Dim stmin As Double = Math.Min(stp(0), Math.Min(stp(1), stp(2)))
-        phimob = (stmax - stmin) * sinphi / (-sinphi * (stmax + stmin) + 2 * co * cosphi + 0.0000001)
+        phimob = CommittedSinPhiMob()
         Dim sinphimob As Double
         sinphimob = (sinphi - sinpsi) / (1 - sinphi * sinpsi)
         sinpsiEl = 0
@@ -1694,6 +1679,21 @@ finish:
 
 
     ''' <summary>
+    ''' Mobilised sin(phi) of the last committed stress, from its largest and smallest principal
+    ''' values (the in-plane ones from spec2D, zz as the third). The 1e-7 keeps the denominator
+    ''' non-zero for co = 0 and a stress-free state.
+    ''' </summary>
+    Private Function CommittedSinPhiMob() As Double
+        Dim stp(2) As Double
+        Dim stproj(2, 1) As Double
+        Dim strep As Boolean
+        spec2D(stot(0), stot(1), stot(2), stp, stproj, strep)
+        stp(2) = stot(3)
+        Dim stmax As Double = Math.Max(stp(0), Math.Max(stp(1), stp(2)))
+        Dim stmin As Double = Math.Min(stp(0), Math.Min(stp(1), stp(2)))
+        Return (stmax - stmin) * sinphi / (-sinphi * (stmax + stmin) + 2 * co * cosphi + 0.0000001)
+    End Function
+    ''' <summary>
     ''' Spectral decomposition of the in-plane tensor (sx, sy, sxy). sp holds the two eigenvalues,
     ''' largest first. Column i of eigproj is the projection (xx, yy, xy) of eigenvalue i.
     ''' </summary>
@@ -1858,14 +1858,7 @@ finish:
             ' ******** inits for stage 0
             'calculaton of beta
             Dim phimob As Double
-            Dim stp(2) As Double
-            Dim stproj(2, 1) As Double
-            Dim strep As Boolean
-            spec2D(stot(0), stot(1), stot(2), stp, stproj, strep)
-            stp(2) = stot(3)
-            Dim stmax As Double = Math.Max(stp(0), Math.Max(stp(1), stp(2)))
-            Dim stmin As Double = Math.Min(stp(0), Math.Min(stp(1), stp(2)))
-            phimob = (stmax - stmin) * sinphi / (-sinphi * (stmax + stmin) + 2 * co * cosphi + 0.0000001)
+            phimob = CommittedSinPhiMob()
             Dim sinphimob As Double
             sinphimob = (sinphi - sinpsi) / (1 - sinphi * sinpsi)
             Dim sinpsitemp As Double = Math.Sin(10 / 360 * 2 * Math.PI)
