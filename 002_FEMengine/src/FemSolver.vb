@@ -300,16 +300,29 @@ Partial Public Class FemSolver
     End Sub
 
 
+    ''' <summary>
+    ''' Counts the flow nodes by their code: 0 free, 1 imposed head, 2 inactive.
+    ''' </summary>
+    Private Sub CountFlowNodes(flowNode() As Integer)
+        NpwConstrained = 0
+        NpwInactive = 0
+        Npwfree = 0
+        For i = 0 To flowNode.Count - 1
+            If flowNode(i) = 0 Then
+                Npwfree += 1
+            ElseIf flowNode(i) = 1 Then
+                NpwConstrained += 1
+            ElseIf flowNode(i) = 2 Then
+                NpwInactive += 1
+            End If
+        Next
+    End Sub
+
     Public Sub ReNumberingFlow()
         Dim flowNode() As Integer
         Dim NFreeFound As Integer
         Dim NconstFound As Integer
         Dim NinactiveFound As Integer
-        ' The counts are rebuilt from the final markings below, so a node listed in several lists
-        ' is counted once.
-        NpwConstrained = FemStages(currentStage).imposeHnodesFlow.Count
-        NpwInactive = FemStages(currentStage).DeactivateNodesFlow.Count
-        Npwfree = Nodes.Count - NpwInactive - NpwConstrained
 
         ReDim flowNode(Nodes.Count - 1)
         ReDim MappingSchemeFlow(Nodes.Count - 1)
@@ -332,18 +345,9 @@ Partial Public Class FemSolver
             flowNode(FemStages(currentStage).equalDofsFlow(i).SlaveNodeId - 1) = 2
         Next
 
-        NpwConstrained = 0
-        NpwInactive = 0
-        Npwfree = 0
-        For i = 0 To flowNode.Count - 1
-            If flowNode(i) = 0 Then
-                Npwfree += 1
-            ElseIf flowNode(i) = 1 Then
-                NpwConstrained += 1
-            ElseIf flowNode(i) = 2 Then
-                NpwInactive += 1
-            End If
-        Next
+        ' The counts are taken from the final markings, so a node listed in several lists is
+        ' counted once.
+        CountFlowNodes(flowNode)
 
         ' Codes are 0 free, 1 imposed head, 2 inactive. Each group is numbered after the previous
         ' one: free nodes first, then imposed ones from Npwfree, then inactive ones from
@@ -425,18 +429,7 @@ Partial Public Class FemSolver
 
         ' The counts are rebuilt from the final markings, so a node listed twice or in several
         ' lists is still counted once.
-        NpwConstrained = 0
-        NpwInactive = 0
-        Npwfree = 0
-        For i = 0 To flowNode.Count - 1
-            If flowNode(i) = 0 Then
-                Npwfree += 1
-            ElseIf flowNode(i) = 1 Then
-                NpwConstrained += 1
-            ElseIf flowNode(i) = 2 Then
-                NpwInactive += 1
-            End If
-        Next
+        CountFlowNodes(flowNode)
 
         For i = 0 To Nodes.Count - 1
             If flowNode(i) = 0 Then
