@@ -315,6 +315,9 @@ L0:
 L0:
             DrawResultsSettings(ResultsSystem.Deflections).UseLine = ALine
             DrawResultsSettings(ResultsSystem.Deflections).ShowArrows = AArrow
+            If PenLoad IsNot Nothing Then PenLoad.Dispose()
+            If BrushM IsNot Nothing Then BrushM.Dispose()
+            If BrushText IsNot Nothing Then BrushText.Dispose()
 
 
         End Sub
@@ -338,8 +341,10 @@ L0:
             ScaleY = MyG.ScaleY
 
             Dim MyStr As String
-            ' This method has no ft_lbs check, so the value passed is always 2.
             Dim PREC As Integer = 2
+            If MyI.UnitSystem = HydroPressure_Units.ft_lbs Then
+                PREC = 4
+            End If
             MyStr = MyI.UnitD  '"m"
 
             Call MODgraphs.Draw_NewSingleArrayGraph(g, MyWW.DXenvNglobal, MyWW.RES.EL, 1, MyG, DrawResultsSettings(ResultsSystem.Deflections), SCLDraw, MyWW.RES.x, Xo, Yo, Show_MinMax, MyStr, 2, DrawResultsSettings(ResultsSystem.Deflections).MyFillBrush, False, MyGS, PREC, MyFont)
@@ -348,6 +353,9 @@ L0:
 L0:
             DrawResultsSettings(ResultsSystem.Deflections).UseLine = ALine
             DrawResultsSettings(ResultsSystem.Deflections).ShowArrows = AArrow
+            If PenLoad IsNot Nothing Then PenLoad.Dispose()
+            If BrushM IsNot Nothing Then BrushM.Dispose()
+            If BrushText IsNot Nothing Then BrushText.Dispose()
         End Sub
 
 

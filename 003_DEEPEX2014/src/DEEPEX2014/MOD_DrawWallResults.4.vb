@@ -65,6 +65,9 @@ Partial Module MOD_DrawWallResults
 ErrH:
             DrawResultsSettings(10).UseLine = UseLineSav
             DrawResultsSettings(10).ShowArrows = ShowArrowsSav
+            If aPen IsNot Nothing Then aPen.Dispose()
+            If myBrush IsNot Nothing Then myBrush.Dispose()
+            If myBrush2 IsNot Nothing Then myBrush2.Dispose()
 
         End Sub
         '------------------------------------------------------------------------------------------------------------------------
@@ -97,9 +100,9 @@ ErrH:
             Dim sclX As Double = MyG.ScaleX
             Dim sclY As Double = MyG.ScaleY
             Dim UnitStr As String
-            ' Global deflections always use 2 decimals. There is no 4-decimal case for UnitSystem
-            ' 6 here.
+            ' Global deflections use 2 decimals, or 4 for UnitSystem 6, as the local envelope does.
             Dim LocDecPnt As Integer = 2
+            If MyI.UnitSystem = 6 Then LocDecPnt = 4 ' for Displacements (converted to inches)
             UnitStr = MyI.UnitD
 
             ' Active Global Displacements
@@ -115,6 +118,9 @@ ErrH:
 ErrH:
             DrawResultsSettings(10).UseLine = UseLineSav
             DrawResultsSettings(10).ShowArrows = ShowArrowsSav
+            If aPen IsNot Nothing Then aPen.Dispose()
+            If myBrush IsNot Nothing Then myBrush.Dispose()
+            If myBrush2 IsNot Nothing Then myBrush2.Dispose()
 
         End Sub
         ''' <summary>
@@ -179,6 +185,9 @@ ErrH:
                                          DrawResultsSettings(1).MyFillBrush, True, MyGS, LocDecPnt, MyFont)
 
             End If
+            aPen.Dispose()
+            myBrush.Dispose()
+            myBrush2.Dispose()
 
         End Sub
         ''' <summary>
@@ -231,6 +240,9 @@ ErrH:
 
 
             End If
+            aPen.Dispose()
+            myBrush.Dispose()
+            myBrush2.Dispose()
 
         End Sub
         '-----------------------------------------------------------------------------------------
@@ -340,6 +352,9 @@ ErrH:
                                          LocDecPnt, MyFont)
 
             End If
+            aPen.Dispose()
+            myBrush.Dispose()
+            myBrush2.Dispose()
 
         End Sub
         '-----------------------------------------------------------------------------------------
@@ -372,6 +387,9 @@ ErrH:
             Draw_NewSinglePointGraph(g, MyN, MyWW.Wnet, MyWW.RES.EL, 1, MyG, DrawResultsSettings(4), _
                                          SCLDraw, MyWW.RES.x, Xo, Yo, Show_MinMax, UnitStr, 2, _
                                          DrawResultsSettings(4).MyFillBrush, False, MyGS, LocDecPnt, MyFont)
+            aPen.Dispose()
+            myBrush.Dispose()
+            myBrush2.Dispose()
 
         End Sub
 
@@ -425,6 +443,8 @@ ErrH:
 
 
             End If
+            myBrush.Dispose()
+            myBrush2.Dispose()
 
         End Sub
 
