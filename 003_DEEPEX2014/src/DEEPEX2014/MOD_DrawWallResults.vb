@@ -101,6 +101,7 @@ Namespace DEEPEX2014
                                     Su.Q(0).Z1 = F.z(0)
                                     Su.Q(0).Z2 = F.z(0)
                                     DrawDeepEX2D.DrawSurcharge(g, Su, 0, CInt(MyXo), CInt(MyYo), MyG, DS.ProjectInfo, CoreThickness, False, ShowTransparentLevel, MyFontSmall, Color.Blue)
+                                    MyXList.Add(iLL.x1)
 
                                 End If
                             End If
