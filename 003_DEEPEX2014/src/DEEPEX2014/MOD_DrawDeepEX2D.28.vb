@@ -464,6 +464,7 @@ Partial Module MOD_DrawDeepEX2D
                 ' settings 8, while the remaining settings come from 30.
                 Draw_NewSinglePointGraph(g, 0, PPLOT, MyWW.RES.EL, 1.0#, MyG, DrawResultsSettings(30), SCLDraw, MyWW.RES.x, Xo, Yo, Show_MinMax, FL, DrawResultsSettings(28).CustomType, DrawResultsSettings(8).MyFillBrush, False, MyGS, PlotED, MyFont)
             End If
+            pGSED.Dispose() : BrushF.Dispose() : BrushC.Dispose() : BrushG.Dispose()
 
         End Sub
 

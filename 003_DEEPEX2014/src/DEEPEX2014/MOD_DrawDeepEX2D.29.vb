@@ -42,6 +42,7 @@ Partial Public Class DrawDeepEX2D
 
 
         End If
+        Pe1.Dispose() : A.Dispose() : B.Dispose() : SB.Dispose()
 
     End Sub
 
@@ -72,6 +73,7 @@ Partial Public Class DrawDeepEX2D
             MODgraphs.Draw_NewSinglePointGraph(g, 0, AR, MyWW.RES.EL, 1.0#, MyG, DrawResultsSettings(31), SCLDraw, MyWW.RES.x, Xo, Yo, Show_MinMax, ST, DrawResultsSettings(28).CustomType, DrawResultsSettings(8).MyFillBrush, False, MyGS, FNT, MyFont)
 
         End If
+        Pe1.Dispose() : A.Dispose() : B.Dispose() : SB.Dispose()
 
     End Sub
 

@@ -33,6 +33,7 @@ Namespace DEEPEX2014
                     Next
                     Draw_NewSinglePointGraph(g, 0, MyData, MyWW.RES.EL, 1, MyG, DrawResultsSettings(32), SCLDraw, MyWW.RES.x, Xo, Yo, Show_MinMax, MyU, DrawResultsSettings(28).CustomType, DrawResultsSettings(8).MyFillBrush, False, MyGS, DecNum, MyFont)
                 End If
+                PenBlack.Dispose() : BlackBrush.Dispose() : TextBrush.Dispose() : PressBrush.Dispose()
             End Sub
             Public Shared Sub Draw_WallCombinedRatioDiagram(ByRef g As System.Drawing.Graphics, ByVal MyN As Integer, ByRef MyWW As WallResults, ByVal MyG As GraphSetting, ByVal SCLDraw As Double, ByVal Xo As Double, ByVal Yo As Double, ByRef ShowStressC As Boolean, ByRef MyGS As GraphSetting, ByRef MyFont As Font)
                 Dim PenBlack As New System.Drawing.Pen(Color.Black)
@@ -58,6 +59,7 @@ Namespace DEEPEX2014
                     Next
                     Draw_NewSinglePointGraph(g, 0, MyData, MyWW.RES.EL, 1, MyG, DrawResultsSettings(30), SCLDraw, MyWW.RES.x, Xo, Yo, Show_MinMax, MyU, DrawResultsSettings(28).CustomType, DrawResultsSettings(8).MyFillBrush, False, MyGS, DecNum, MyFont)
                 End If
+                PenBlack.Dispose() : BlackBrush.Dispose() : TextBrush.Dispose() : PressBrush.Dispose()
             End Sub
             Public Shared Sub Draw_WallMomentRatioDiagram(ByRef g As System.Drawing.Graphics, ByVal MyN As Integer, ByRef MyWW As WallResults, ByVal MyG As GraphSetting, ByVal SCLDraw As Double, ByVal Xo As Double, ByVal Yo As Double, ByRef ShowStressC As Boolean, ByRef MyGS As GraphSetting, ByRef MyFont As Font)
                 Dim PenBlack As New System.Drawing.Pen(Color.Black)
@@ -83,6 +85,7 @@ Namespace DEEPEX2014
                     Next
                     Draw_NewSinglePointGraph(g, 0, MyData, MyWW.RES.EL, 1, MyG, DrawResultsSettings(31), SCLDraw, MyWW.RES.x, Xo, Yo, Show_MinMax, MyU, DrawResultsSettings(28).CustomType, DrawResultsSettings(8).MyFillBrush, False, MyGS, DecNum, MyFont)
                 End If
+                PenBlack.Dispose() : BlackBrush.Dispose() : TextBrush.Dispose() : PressBrush.Dispose()
             End Sub
 
 
@@ -348,6 +351,7 @@ Namespace DEEPEX2014
                     Next
                     Draw_NewSinglePointGraph(g, 0, tDist, tELs, 1, MyG, DrawResultsSettings(39), SCLDraw, MyWW.RES.x, Xo, Yo, Show_MinMax, MyU, 2, DrawResultsSettings(0).MyFillBrush, True, MyGS, DecNum, MyFont)
                 End If
+                PenBlack.Dispose() : BlackBrush.Dispose() : TextBrush.Dispose()
             End Sub
         End Class
 

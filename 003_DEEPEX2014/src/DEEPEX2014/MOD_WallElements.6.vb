@@ -546,6 +546,7 @@ Partial Module MOD_WallElements
                                         False, MyGS, DecimalR, MyFont)
 
             End If
+            Mypen.Dispose() : STLBruh.Dispose() : STLBrushF.Dispose() : TVar.Dispose()
 
         End Sub
         Public Sub Draw_WallShearRatioDiagram(ByRef g As Graphics, MyN As Integer, ByRef MyWW As WallElement, MyG As GraphSetting, SCLDraw As Double, Xo As Double, Yo As Double,
@@ -599,6 +600,7 @@ Partial Module MOD_WallElements
                                         False, MyGS, DecimalR, MyFont)
 
             End If
+            Mypen.Dispose() : STLBruh.Dispose() : STLBrushF.Dispose() : TVar.Dispose()
 
         End Sub
         Public Sub Draw_WallMomentRatioDiagram(ByRef g As Graphics, MyN As Integer, ByRef MyWW As WallElement, MyG As GraphSetting, SCLDraw As Double, Xo As Double, Yo As Double,
@@ -652,6 +654,7 @@ Partial Module MOD_WallElements
                                         False, MyGS, DecimalR, MyFont)
 
             End If
+            Mypen.Dispose() : STLBruh.Dispose() : STLBrushF.Dispose() : TVar.Dispose()
 
         End Sub
 
