@@ -17,7 +17,7 @@ Module MOD_DRAW_TOP_VIEW
             ' TOP VIEW: STRUCTURAL LAYOUT IMAGE
 
             Dim MyPlanView As New Bitmap(MyWidth, MyHeight)
-            Dim mygraph As Graphics = Graphics.FromImage(MyPlanView)
+            Using mygraph As Graphics = Graphics.FromImage(MyPlanView)
 
 
             Dim XG1, YG1 As Double
@@ -41,7 +41,7 @@ Module MOD_DRAW_TOP_VIEW
             ' Int floors, so Xmin snaps down to a multiple of 10 even when negative: Left = -13
             ' gives -20, and Left = 7 gives 0.
             MyGraphSetting.Xmin = Int(MyGraphSetting.Xmin / 10.0) * 10
-            MyGraphSetting.Ymax = Int(MyGraphSetting.Xmax / 10.0) * 10 + 10
+            MyGraphSetting.Xmax = Int(MyGraphSetting.Xmax / 10.0) * 10 + 10
 
             ' SCL is pixels per length unit across the usable width. Example: width 860, Xmin -20
             ' and Xmax 60 give (860 - 60) / 80 = 10 px per unit. Xmax must differ from Xmin.
@@ -102,6 +102,7 @@ Module MOD_DRAW_TOP_VIEW
             End If
 
             Return MyPlanView
+            End Using
         End Function
 
 
@@ -519,7 +520,7 @@ Module MOD_DRAW_TOP_VIEW
                             XC(3) = MyG.Xmax
                             YC(3) = MyG.Ymax
 
-                            XC(4) = MyG.Xmin
+                            XC(4) = MyG.Xmax
                             YC(4) = MyG.Ymin
                             L = 4
 
@@ -691,7 +692,7 @@ Module MOD_DRAW_TOP_VIEW
                                 YC(2) = MyG.Ymax
                                 XC(3) = MyG.Xmax
                                 YC(3) = MyG.Ymax
-                                XC(4) = MyG.Xmin
+                                XC(4) = MyG.Xmax
                                 YC(4) = MyG.Ymin
                                 L = 4
 
@@ -749,7 +750,7 @@ Module MOD_DRAW_TOP_VIEW
                             Yiw = MyYo + (MyG.Ymax - YC(0)) * MyG.ScaleY
                             mypath.AddLine(j, k, i, Yiw)
 
-                            g.FillPath(MySolidBrush, mypath)
+                            g.FillPath(mysolidbrushIn, mypath)
                         End If
 
                     End If
@@ -877,7 +878,7 @@ Module MOD_DRAW_TOP_VIEW
                 Else
 
                     YLint2 = MyWY + OffSet * Math.Sin(XLint1) + myTan * (MyG.Xmin - Winst.X)
-                    If YLint2 < MyG.Ymin Or YLint2 > MyG.Xmax Then Exit Sub
+                    If YLint2 < MyG.Ymin Or YLint2 > MyG.Ymax Then Exit Sub
 
                     m = Math.Sqrt((MyG.Xmin - Winst.X) ^ 2 + (YLint2 - MyWY) ^ 2) / Z
 
@@ -906,8 +907,8 @@ Module MOD_DRAW_TOP_VIEW
                 Else
 
                     YLint1 = MyWY + OffSet * Math.Sin(XLint1) + myTan * (MyG.Xmax - Winst.X)
-                    n = Math.Sqrt((MyG.Xmax - Winst.X) ^ 2 + (YLint2 - MyWY) ^ 2) / Z
-                    If YLint1 < MyG.Ymin Or YLint2 > MyG.Xmax Then Exit Sub
+                    n = Math.Sqrt((MyG.Xmax - Winst.X) ^ 2 + (YLint1 - MyWY) ^ 2) / Z
+                    If YLint1 < MyG.Ymin Or YLint1 > MyG.Ymax Then Exit Sub
 
                     Try
                         n = n * (MyG.Xmax - Winst.X) / Math.Abs(MyG.Xmax - Winst.X)
@@ -1815,7 +1816,10 @@ Module MOD_DRAW_TOP_VIEW
                         SHYH = MySB2bis - MyW.Sheet.b * SCL
                         SBYH = MySBis
 
+                        sin45 = -THETA * Math.PI / 180
                         Rotate_Coordinates(MySBis, MySB2bis, x1, y1, sin45)
+
+                        Rotate_Coordinates(SBYH, SHYH, x1, y1, sin45)
 
                         Call Draw_SheetPileSection(g, MyW.Sheet, SCL, MySBis, MySB2bis, False, colorB, Color.Empty, THETA)
 
@@ -2224,10 +2228,10 @@ Module MOD_DRAW_TOP_VIEW
                 XL1(2) = MyG.Xmax
                 XL1(3) = MyG.Xmin
 
-                YL1(0) = ILY + (MyG.Xmin - ILX) / MyM
-                YL1(1) = ILY + (MyG.Xmax - ILX) / MyM
-                YL1(2) = IRY + (MyG.Xmax - IRX) / MyM
-                YL1(3) = IRY + (MyG.Xmin - IRX) / MyM
+                YL1(0) = ILY - (MyG.Xmin - ILX) / MyM
+                YL1(1) = ILY - (MyG.Xmax - ILX) / MyM
+                YL1(2) = IRY - (MyG.Xmax - IRX) / MyM
+                YL1(3) = IRY - (MyG.Xmin - IRX) / MyM
             Else
                 ' x = ILX - (y - ILY) * tan(angle) keeps each band edge perpendicular to the
                 ' rotated section direction.
@@ -2323,10 +2327,10 @@ Module MOD_DRAW_TOP_VIEW
                 XL1(2) = MyG.Xmax
                 XL1(3) = MyG.Xmin
 
-                YL1(0) = ILY + (MyG.Xmin - ILX) / MyM
-                YL1(1) = ILY + (MyG.Xmax - ILX) / MyM
-                YL1(2) = IRY + (MyG.Xmax - IRX) / MyM
-                YL1(3) = IRY + (MyG.Xmin - IRX) / MyM
+                YL1(0) = ILY - (MyG.Xmin - ILX) / MyM
+                YL1(1) = ILY - (MyG.Xmax - ILX) / MyM
+                YL1(2) = IRY - (MyG.Xmax - IRX) / MyM
+                YL1(3) = IRY - (MyG.Xmin - IRX) / MyM
             Else
                 XL1(0) = ILX - (MyG.Ymin - ILY) * MyM
                 XL1(1) = IRX - (MyG.Ymin - IRY) * MyM
