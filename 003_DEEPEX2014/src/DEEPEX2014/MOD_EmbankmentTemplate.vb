@@ -141,6 +141,8 @@ Public Module MOD_EmbankmentTemplate
             T1.STONEC_SPACING = Me.STONEC_SPACING
             T1.UseGeotextiles = Me.UseGeotextiles
             T1.SoilReinfSpacingV = Me.SoilReinfSpacingV
+            T1.SoilReinf = Me.SoilReinf
+            T1.IncludeAllSoilRstages = Me.IncludeAllSoilRstages
             T1.SurchargeType = Me.SurchargeType
             T1.qSur = Me.qSur
             T1.NoTracks = Me.NoTracks
@@ -279,6 +281,13 @@ Public Module MOD_EmbankmentTemplate
             'Subgrade elevations
             w.WriteElementString("SubGradeElevationMode", SubGradeElevationMode)
             w.WriteElementString("SubgradeElevation", SubgradeElevation)
+            w.WriteElementString("IsRevetment", IsRevetment)
+            w.WriteElementString("SPECIFY_TOE_ON_LEFT", SPECIFY_TOE_ON_LEFT)
+            w.WriteElementString("SPECIFY_TOE_ON_RIGHT", SPECIFY_TOE_ON_RIGHT)
+            w.WriteElementString("SPECIFY_CORE_EXTENSION_RIGHT", SPECIFY_CORE_EXTENSION_RIGHT)
+            w.WriteElementString("TOE_CORE_EXTENSION_RIGHT", TOE_CORE_EXTENSION_RIGHT)
+            w.WriteElementString("TOE_CORE_HEIGHT_RIGHT", TOE_CORE_HEIGHT_RIGHT)
+            w.WriteElementString("SoilReinfSpacingV", SoilReinfSpacingV)
             '
             w.WriteEndElement()
         End Sub
@@ -364,6 +373,13 @@ Public Module MOD_EmbankmentTemplate
                         'Subgrade elevations
                     Case "SubGradeElevationMode" : Me.SubGradeElevationMode = (w0.InnerText)
                     Case "SubgradeElevation" : Me.SubgradeElevation = (w0.InnerText)
+                    Case "IsRevetment" : Me.IsRevetment = (w0.InnerText)
+                    Case "SPECIFY_TOE_ON_LEFT" : Me.SPECIFY_TOE_ON_LEFT = (w0.InnerText)
+                    Case "SPECIFY_TOE_ON_RIGHT" : Me.SPECIFY_TOE_ON_RIGHT = (w0.InnerText)
+                    Case "SPECIFY_CORE_EXTENSION_RIGHT" : Me.SPECIFY_CORE_EXTENSION_RIGHT = (w0.InnerText)
+                    Case "TOE_CORE_EXTENSION_RIGHT" : Me.TOE_CORE_EXTENSION_RIGHT = (w0.InnerText)
+                    Case "TOE_CORE_HEIGHT_RIGHT" : Me.TOE_CORE_HEIGHT_RIGHT = (w0.InnerText)
+                    Case "SoilReinfSpacingV" : Me.SoilReinfSpacingV = (w0.InnerText)
                 End Select
             Next
         End Sub
