@@ -252,6 +252,7 @@ Partial Module MOD_ExtrudedStructure
                 dtri.Color2 = tri.Color2
                 dtri.Color3 = tri.Color3
                 dtri.id = vertId
+                vertId += 1
                 dtri.Type = tri.TYPE
                 dtri.Normal = nproj
                 myMeshExtruded.triangleList.Add(dtri)
@@ -317,6 +318,8 @@ Partial Module MOD_ExtrudedStructure
             MyDetect.GRP = New GraphicsPath
 
             DrawTriangleLatitude(gmp, MyPen, g, MyBrushYellow, MyMeshType)
+            MyBrushYellow.Dispose()
+            MyBrushOrange.Dispose()
 
         End Sub
 
