@@ -266,6 +266,7 @@ Partial Module MOD_ExtrudedStructure
                     End If
                 End If
             End If
+            PenIntersect.Dispose()
         End Sub
         Public Shared Sub DrawExtrudedBuildingsOnSection(ByRef MyN As Integer, ByRef EXT As List(Of ExtrudedStructure),
                     ByRef g As System.Drawing.Graphics, ByRef MyG As MODgraphs.GraphSetting,
