@@ -219,6 +219,7 @@ Partial Module MOD_ExtrudedStructure
         ''' </summary>
         Sub MoveElevations(ByRef DZ As Double)
             Me.TopEL += DZ
+            Me.BaseEL += DZ
             For i As Integer = 0 To Me.VertLatLong.Count - 1
                 MoveNodeZ(Me.VertLatLong(i), DZ)
             Next
@@ -289,7 +290,7 @@ Partial Module MOD_ExtrudedStructure
             If DS.UseRightWall = True Then
                 Dim xc As Double = Me.AveLocation.X
                 Dim yc As Double = Me.AveLocation.Y
-                If DS.AngleFromY = 0 Then 'define locations in terms of entered coordinates
+                If DS.AngleFromY <> 0 Then 'define locations in terms of entered coordinates
                     Rotate_Coordinates(xc, yc, DS.Staging(0).MyWall.X, DS.Staging(0).MyWall.Y, -RAD(DS.AngleFromY))
                 End If
                 If xc < DS.Staging(0).MyWall.X Then
@@ -311,7 +312,7 @@ Partial Module MOD_ExtrudedStructure
 
             Dim xc As Double = Me.AveLocation.X
             Dim yc As Double = Me.AveLocation.Y
-            If DS.AngleFromY = 0 Then 'define locations in terms of entered coordinates
+            If DS.AngleFromY <> 0 Then 'define locations in terms of entered coordinates
                 Rotate_Coordinates(xc, yc, DS.Staging(0).MyWall.X, DS.Staging(0).MyWall.Y, -RAD(DS.AngleFromY))
             End If
             ' A centre exactly at the wall's X counts as the left side (-1).
