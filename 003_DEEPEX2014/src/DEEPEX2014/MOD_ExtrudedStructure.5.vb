@@ -64,6 +64,7 @@ Partial Module MOD_ExtrudedStructure
                 MyX = Xo + MyG.ScaleX * (MyG.Xmax - MyG.Xmin) / 2.0
                 bk = New Drawing.SolidBrush(Drawing.Color.FromArgb(235, Drawing.Color.LightGray))
                 Call DrawCenterTextAt(g, MySt, MyFontLarge, Drawing.Brushes.Black, MyX, 60 + yT1, bk)
+                bk.Dispose()
                 bk = Nothing
                 ' yT1 is passed ByRef and moved down 60 pixels after each block. This makes the
                 ' next text block, here or in the caller, appear below this one.
@@ -81,6 +82,7 @@ UTILITY_DAMAGE:
                 MyX = Xo + MyG.ScaleX * (MyG.Xmax - MyG.Xmin) / 2.0
                 bk = New Drawing.SolidBrush(Drawing.Color.FromArgb(235, Drawing.Color.LightGray))
                 Call DrawCenterTextAt(g, MySt, MyFontLarge, Drawing.Brushes.Black, MyX, 60 + yT1, bk)
+                bk.Dispose()
                 bk = Nothing
                 yT1 += 60
             End If
@@ -234,6 +236,7 @@ CONSTANT_ELEVATION:
                 bCheck = True
                 zMED = Math.Min(zMED, zMed2)
             Next
+            If Not bCheck Then Exit Sub
             zG = zMED - BaseEL
             Call MoveElevations(zG)
             BaseEL = zMED
@@ -258,7 +261,7 @@ CONSTANT_ELEVATION:
 
             If L.Count > 1 Then
                 For i = 0 To L.Count - 2
-                    For j = 0 To L.Count - 1
+                    For j = i + 1 To L.Count - 1
                         If CL(i) < CL(j) Then
                             ' CL and iL are always swapped together, so each cost stays paired
                             ' with the index of its building. The returned list holds building
@@ -270,7 +273,7 @@ CONSTANT_ELEVATION:
                 Next
             End If
             If MaxNumber > 0 Then
-                iL.Capacity = MaxNumber
+                If iL.Count > MaxNumber Then iL.RemoveRange(MaxNumber, iL.Count - MaxNumber)
                 iL.TrimExcess()
             End If
 
