@@ -93,6 +93,7 @@ Partial Module MOD_ExtrudedStructure
                     Pt2.Z = VP(j).Z
                     Vp2.Add(Pt2)
                 Next
+                gMAP.Dispose()
 
                 If importAsBuildings Then
 
@@ -438,6 +439,7 @@ Partial Module MOD_ExtrudedStructure
                 Dim D1 As Double = Math.Sqrt((MyPT.X - vp(N1).X) ^ 2 + (MyPT.Y - vp(N1).Y) ^ 2)
                 MyPT.Z = vp(N1).Z + (vp(N2).Z - vp(N1).Z) * D1 / D
                 LN.Add(MyPT)
+                MyPT = New NODE(False)
             End If
 
             If VectorLineSegmentIntersect(NC, THETArad, vp(N1), vp(N3), MyPT, False) Then
@@ -445,6 +447,7 @@ Partial Module MOD_ExtrudedStructure
                 D = Math.Sqrt((vp(N3).X - vp(N1).X) ^ 2 + (vp(N3).Y - vp(N1).Y) ^ 2)
                 MyPT.Z = vp(N1).Z + (vp(N3).Z - vp(N1).Z) * D1 / D
                 LN.Add(MyPT)
+                MyPT = New NODE(False)
             End If
 
             If VectorLineSegmentIntersect(NC, THETArad, vp(N2), vp(N3), MyPT, False) Then
@@ -661,7 +664,7 @@ Partial Module MOD_ExtrudedStructure
 
         Public Shared Sub WriteListToXML(ByRef w As Xml.XmlWriter, ByRef L As List(Of ExtrudedWall), Optional ByRef GENNAME As String = "ExtrudedWalls")
             w.WriteStartElement(GENNAME)
-            w.WriteStartAttribute("ID", GENNAME)
+            w.WriteAttributeString("ID", GENNAME)
             ' Each wall is given its zero-based position in the list.
             Dim K As Integer = -1
             For Each w2 In L
