@@ -27,7 +27,7 @@ Partial Module MOD_ExtrudedStructure
         ''' </summary>
         Sub WriteToXML(ByRef w As XmlWriter, ByRef ID As String)
             w.WriteStartElement("ExtrudedWall")
-            w.WriteStartAttribute("ID", ID)
+            w.WriteAttributeString("ID", ID)
 
             w.WriteElementString("Name", Name)
             w.WriteElementString("BaseEL", BaseEL)
@@ -241,7 +241,7 @@ Partial Module MOD_ExtrudedStructure
             If DS.UseRightWall Then
                 Dim x As Double = Foot.x
                 Dim y As Double = Foot.y
-                If DS.AngleFromY = 0 Then
+                If DS.AngleFromY <> 0 Then
                     Rotate_Coordinates(x, y, DS.Staging(0).MyWall.X, DS.Staging(0).MyWall.Y, -RAD(DS.AngleFromY))
                 End If
                 ' A footing exactly on either wall's X falls through to 1.
@@ -259,7 +259,7 @@ Partial Module MOD_ExtrudedStructure
             GetWallSide = 1
             Dim x As Double = Foot.x
             Dim y As Double = Foot.y
-            If DS.AngleFromY = 0 Then
+            If DS.AngleFromY <> 0 Then
                 Rotate_Coordinates(x, y, DS.Staging(0).MyWall.X, DS.Staging(0).MyWall.Y, -RAD(DS.AngleFromY))
             End If
             ' A footing on or left of MyW.X counts as side -1.
