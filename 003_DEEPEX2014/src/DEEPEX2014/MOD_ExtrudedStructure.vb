@@ -261,7 +261,7 @@ Partial Public Module MOD_ExtrudedStructure
             Name = baseFILE.Substring(IX1 + 1, IX2 - IX1 - 2)
             IX1 = IX2
             IX2 = baseFILE.LastIndexOf(")")
-            Me.GoogleID = baseFILE.Substring(IX1, IX2 - IX1 - 1)
+            Me.GoogleID = baseFILE.Substring(IX1 + 1, IX2 - IX1 - 1)
             '-------------------------------------------------------
             If My.Computer.FileSystem.FileExists(FFileName) Then        'FOOTPRINT AREA
                 Me.FootPrint.ReadFromTextFile(FFileName)
@@ -447,7 +447,8 @@ Partial Public Module MOD_ExtrudedStructure
                     Next
                 End If
             Catch ex As Exception
-                F1 = F1
+                FileClose(F1)
+                Throw
             End Try
             If ReceiverP.Count > 0 Then
                 ' BaseEL and TopEL are the lowest and highest Z of the vertices read. They stay
@@ -490,7 +491,8 @@ Partial Public Module MOD_ExtrudedStructure
                     ReceiverT.Add(T)
                 End While
             Catch ex As Exception
-                F1 = F1
+                FileClose(F1)
+                Throw
             End Try
             FileClose(F1)
             '-------------------------
@@ -514,11 +516,11 @@ Partial Public Module MOD_ExtrudedStructure
             HT(3) = 35
             '----------------------------------------------------------------------------------
             If MyI.UnitSystem > 1 Then
-                ' Thresholds and results are both scaled by 3.2808 (1/0.3048), so the comparison
+                ' Thresholds and results are both scaled by 0.3048, so the comparison
                 ' and the result stay in one unit.
                 For i = 0 To DeptT.GetUpperBound(0)
-                    DeptT(i) = DeptT(i) * 3.280839895013123
-                    HT(i) = HT(i) * 3.280839895013123
+                    DeptT(i) = DeptT(i) * 0.3048
+                    HT(i) = HT(i) * 0.3048
                 Next
             End If
             '----------------------------------------------
@@ -682,7 +684,7 @@ Partial Public Module MOD_ExtrudedStructure
         '======================================================================================================================
         Public Shared Sub SaveXMLlist(ByRef w As System.Xml.XmlWriter, ByRef L As List(Of ExtrudedStructure), ByRef GENNAME As String, Optional i1 As Integer = -1, Optional Nmax As Integer = 100)
             w.WriteStartElement(GENNAME)
-            w.WriteStartAttribute("ID", GENNAME)
+            w.WriteAttributeString("ID", GENNAME)
             Dim i = -1
             If i1 < 0 Then
                 For Each LLx In L
