@@ -53,6 +53,7 @@ Partial Module MOD_ExtrudedStructure
                 y2 = Yo + (MyG.Ymax - WL.NN2.Y) * MyG.ScaleY
                 g.DrawLine(MyPen, x1, y1, x2, y2)
             Next
+            MyPen.Dispose()
 
 
         End Sub
@@ -130,7 +131,7 @@ Partial Module MOD_ExtrudedStructure
                 '###########################################################
 
                 ' start of the triangle
-                Dim MyPath As New Drawing2D.GraphicsPath
+                Using MyPath As New Drawing2D.GraphicsPath
                 Dim ppN1 As GMap.NET.GPoint
                 Dim ppN2 As GMap.NET.GPoint
                 Dim ppN3 As GMap.NET.GPoint
@@ -165,6 +166,7 @@ Partial Module MOD_ExtrudedStructure
                     MidNode.Y = (Pnt(0).Y + Pnt(1).Y + Pnt(2).Y) / 3
                     g.DrawString(MyText, MyFontMedium, Brushes.Red, MidNode)
                 End If
+                End Using
 
 
             Catch Excptn As Exception
@@ -315,7 +317,7 @@ Partial Module MOD_ExtrudedStructure
 
                     If NeedsNewWall Then
                         exwl = New ExtrudedWall()
-                        exwl.Name = WLL.Count + 1
+                        exwl.Name = Walls.Count + 1
                         exwl.TLIST.Add(WLL(iT))
                     End If
                 End If
