@@ -509,7 +509,6 @@ Partial Module MOD_Footings
         Function ReturnPlanVertexList(ByRef MyN As Integer) As List(Of Vertex)
             Dim AL As New List(Of Node3D)
             AL = ReturnPlanNodeList(MyN)
-            Rotate_CoordinatesMult(AL, x, y, RAD(THETA))
             Dim VL As New List(Of Vertex)
             Dim i As Integer
             For i = 0 To AL.Count - 1
