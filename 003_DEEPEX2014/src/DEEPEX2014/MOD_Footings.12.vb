@@ -120,7 +120,7 @@ Partial Module MOD_Footings
             If ReturnListOfInterectionsAlongLinePath.Count > 1 Then
                 ' Walks backward so removals keep lower indices aligned. Points equal to 3 digits
                 ' in X and Y are treated as one intersection.
-                For iz = ReturnListOfInterectionsAlongLinePath.Count - 2 To 1 Step -1
+                For iz = ReturnListOfInterectionsAlongLinePath.Count - 1 To 1 Step -1
                     If Math.Round(ReturnListOfInterectionsAlongLinePath.Item(iz).X, 3) = Math.Round(ReturnListOfInterectionsAlongLinePath.Item(iz - 1).X, 3) Then
                         If Math.Round(ReturnListOfInterectionsAlongLinePath.Item(iz).Y, 3) = Math.Round(ReturnListOfInterectionsAlongLinePath.Item(iz - 1).Y, 3) Then
                             ReturnListOfInterectionsAlongLinePath.RemoveAt(iz)
@@ -207,7 +207,7 @@ Partial Module MOD_Footings
             ' Sorted intersections are taken two at a time as entry and exit x. Each pair becomes
             ' one rectangle spanning z(0) to z(0) + T. The top, z(0) + T, maps to the smaller
             ' screen y.
-            For i = 0 To Plist.Count - 1 Step 2 ' every other
+            For i = 0 To Plist.Count - 2 Step 2 ' every other
                 Dim DP1 As New GraphicsPath
                 Dim xLeft As Integer = Xo + (Plist(i) - MyG.Xmin) * MyG.ScaleX
                 Dim xright As Integer = Xo + (Plist(i + 1) - MyG.Xmin) * MyG.ScaleX
@@ -217,7 +217,9 @@ Partial Module MOD_Footings
                 DP1.CloseFigure()
                 footingPath.AddPath(DP1, False)
             Next
-            DetectPath.GRP.AddPath(footingPath, False)
+            ' A cut touching only a corner leaves footingPath empty, and adding an empty path fails
+            ' under libgdiplus.
+            If footingPath.PointCount > 0 Then DetectPath.GRP.AddPath(footingPath, False)
             Dim jd As Integer = -1
             For Each pf In Piles
                 jd += 1
@@ -355,19 +357,6 @@ Partial Module MOD_Footings
 
         Public Sub modifyunits(ByRef Utemp As UnitConversion, ByRef DoRound As Boolean)
             UnitConvert_Footing(Utemp, DoRound)
-
-            For Each pf In Piles
-                pf.ModifyUnits(Utemp, DoRound)
-            Next
-            For Each LLG In MyLoads
-                LLG.ModifyUnits(Utemp, DoRound)
-            Next
-            For Each AL In MyAreaLoads
-                AL.ModifyUnits(Utemp, DoRound)
-            Next
-            For Each LL In MyLinearLoads
-                LL.ModifyUnits(Utemp, DoRound)
-            Next
         End Sub
 
         ''' <summary>

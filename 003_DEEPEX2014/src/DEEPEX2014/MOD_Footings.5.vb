@@ -490,8 +490,8 @@ Partial Module MOD_Footings
             ' Loads the stage's soil code into MySoil before any pressures are read.
             DS.Return_TempUserCode(MyN, DS.Return_UserCodeIndex, MySoil)
 
-            ' Intersections are used in pairs as the start and end of each solid stretch, so an
-            ' odd count makes i+1 run past the list.
+            ' Intersections are used in pairs as the start and end of each solid stretch; an odd
+            ' last point has no pair and is skipped.
             If ListIntersects.Count = 0 Then Exit Sub
 
             If OptShowFactored Then
@@ -505,7 +505,7 @@ Partial Module MOD_Footings
                 ' Scales the drawing so the peak load is 1.5*T*ScaleY tall. With T=0.5, ScaleY=100
                 ' and q=-20, FACT is 3.75.
                 FACT = 1.5 * T * MyG.ScaleY / Math.Abs(q)
-                For i = 0 To ListIntersects.Count - 1 Step 2
+                For i = 0 To ListIntersects.Count - 2 Step 2
                     Dim z2 As Double = z(0) + T
                     ' A positive pressure is drawn from the top face at z(0)+T, and a negative one
                     ' from the base at z(0).
@@ -518,7 +518,7 @@ Partial Module MOD_Footings
                 ' Each area load is drawn on its own here, whether or not it is a full-area load.
                 For Each It In MyAreaLoads
                     q = It.ReturnDesignPressure(MyN, MySoil, 1)
-                    For iW As Int32 = 0 To ListIntersects.Count - 1 Step 2
+                    For iW As Int32 = 0 To ListIntersects.Count - 2 Step 2
                         Dim z2 As Double = z(0) + T
                         If (q < 0) Then z2 = z(0)
                         DrawFullAreaLoadSide(g, q, Xo, Yo, MyG, DS.ProjectInfo, FACT, ShowTransparentB, TranLevel, MyFont, Color.Red, ListIntersects(iW), ListIntersects(iW + 1), z2, True)
