@@ -290,7 +290,7 @@ Partial Module MOD_Footings
                 qL(II) = qRT / (JJJ + 1.0#)
 
                 If MyW.nPoissonI(II) <> MyW.nPoissonJ(II) Then
-                    qL(II) = 0.0#
+                    qR(II) = 0.0#
                     'CALCULATE RIGHT STRESSES
                     qRT2 = 0
                     For III = 0 To JJJ
@@ -313,10 +313,11 @@ Partial Module MOD_Footings
                         End If
                         qRT2 = qRT2 + qR1(III)
                     Next
-                    qL(II) = qRT2 / (JJJ + 1)
+                    qR(II) = qRT2 / (JJJ + 1)
+                Else
+                    ' An averaged load gives the same pressure at both ends of an element with equal Poisson ratios.
+                    qR(II) = qL(II)
                 End If
-                ' An averaged load gives the same pressure at both ends of each element.
-                qR(II) = qL(II)
             Next
 
             qL(MyW.Nd()) = 0
@@ -539,8 +540,8 @@ L2:
             ' any mElasticLoads scaling applied above for point loads.
             If Not F.Vx(MyN) = 0 Or Not F.Vy(MyN) = 0 Then  'this load is not used in anchor tables...only in section analysis
                 Dim THETA As Double = Mod_Math.RAD(F.THETA)     'actual rotation. Note that footing is rotated to east 5/2016
-                Dim xx As Double = F.Vx(MyN) * MyLF * Math.Cos(THETA)
-                Dim yy As Double = F.Vy(MyN) * MyLF * Math.Sin(THETA)
+                Dim xx As Double = (F.Vx(MyN) * Math.Cos(THETA) - F.Vy(MyN) * Math.Sin(THETA)) * MyLF
+                Dim yy As Double = (F.Vx(MyN) * Math.Sin(THETA) + F.Vy(MyN) * Math.Cos(THETA)) * MyLF
                 Dim zz As Double
                 zz = Y_SurfaceGeneral(MyN1, X, DS, P3)
                 zz = Math.Max(zz, F.z(MyN))                         'only applies if load is above terrain
