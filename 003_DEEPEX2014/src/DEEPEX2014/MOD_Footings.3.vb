@@ -229,7 +229,7 @@ Partial Module MOD_Footings
 
             ' This prefactor divides by (1 - v), so v = 0.5 stays finite here.
             Dim Funsz As Double = (-Py / (8 * PI * (1 - v))) * (-(1 - 2 * v) * (zLC - zhdif) / xR ^ 3 _
-                                    + (1 - 2 * v) * (zLC - zhdif) / RR2 ^ 2 _
+                                    + (1 - 2 * v) * (zLC - zhdif) / RR2 ^ 3 _
                                      - 3 * (zLC - zhdif) ^ 3 / xR ^ 5 _
                                     - (3 * (3 - 4 * v) * zLC * (zLC + zhdif) ^ 2 - 3 * zhdif * (zLC + zhdif) * (5 * zLC - zhdif)) / RR2 ^ 5 _
                                      - 30 * zhdif * zLC * (zLC + zhdif) ^ 3 / RR2 ^ 7)
