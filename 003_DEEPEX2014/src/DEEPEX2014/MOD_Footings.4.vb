@@ -71,7 +71,7 @@ Partial Module MOD_Footings
 
                 ' Width of the rotated cap projected onto the section's x axis. For Bx=2, By=1:
                 ' THETA=0 gives 2, and THETA=90 gives 1.
-                Dim DD As Double = Abs(Bx * Cos(THETA * PI / 180) + By * Sin(THETA * PI / 180))
+                Dim DD As Double = Abs(Bx * Cos(THETA * PI / 180)) + Abs(By * Sin(THETA * PI / 180))
                 Dim NP As Integer = 4
                 ' The rectangle above the cap is 20% of the projected width in pixels, but never
                 ' less than 4. For DD=2 and SCLx=50 it is 20 px wide.
@@ -140,7 +140,12 @@ Partial Module MOD_Footings
                 Catch ex As Exception
                 End Try
 
+                GR.Dispose()
             End If
+            MyPEN.Dispose()
+            MyFont2.Dispose()
+            MyBrush.Dispose()
+            MyC.Dispose()
 
         End Sub
 
@@ -245,7 +250,12 @@ Partial Module MOD_Footings
 
                 End If
 
+                GR.Dispose()
             End If
+            MyPEN.Dispose()
+            MyFont2.Dispose()
+            MyBrush.Dispose()
+            MyC.Dispose()
 
         End Sub
 
@@ -318,6 +328,10 @@ Partial Module MOD_Footings
                     xXmin = Array_FindMin(yy)
                     xXmax = Array_FindMax(yy)
                 Else
+                    MyPEN.Dispose()
+                    MyFont2.Dispose()
+                    MyBrush.Dispose()
+                    MyC.Dispose()
                     Exit Sub
                 End If
             Else
@@ -411,6 +425,11 @@ Partial Module MOD_Footings
                     End Try
                 End If
             End If
+            GR.Dispose()
+            MyPEN.Dispose()
+            MyFont2.Dispose()
+            MyBrush.Dispose()
+            MyC.Dispose()
 
         End Sub
 
@@ -594,6 +613,10 @@ Partial Module MOD_Footings
                 g.DrawString(TXT, MyFont, MyBrush, Xt - i, Yt)
 
             End If
+            MyGR.Dispose()
+            MYPen.Dispose()
+            MyBrush.Dispose()
+            MyFont.Dispose()
 
 
 

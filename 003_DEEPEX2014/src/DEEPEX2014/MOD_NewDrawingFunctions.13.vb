@@ -535,7 +535,7 @@ Partial Module MOD_NewDrawingFunctions
             Dim X_CENTER As Integer
             ' Footing width seen across the section, with the footing and section angles added.
             ' Bx=2 and By=1 give 2 at 0 deg and 1 at 90 deg.
-            Dim MYdisWIDTH As Double = Math.Abs(F.Bx * Math.Cos((F.THETA + THETAdeg) * Math.PI / 180) + F.By * Math.Sin((F.THETA + THETAdeg) * Math.PI / 180))
+            Dim MYdisWIDTH As Double = Math.Abs(F.Bx * Math.Cos((F.THETA + THETAdeg) * Math.PI / 180)) + Math.Abs(F.By * Math.Sin((F.THETA + THETAdeg) * Math.PI / 180))
             Dim X0A As Double = F.x
             If THETAdeg <> 0.0# Then
                 Dim MyX(0 To 0) As Double

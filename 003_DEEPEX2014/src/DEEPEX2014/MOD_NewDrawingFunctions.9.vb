@@ -607,7 +607,7 @@ Partial Module MOD_NewDrawingFunctions
         Dim myW As Double
         ' Footing width projected onto the section, with THETA in degrees. Example: Bx 2, By 1,
         ' THETA 90 gives 1.
-        myW = Math.Abs(F.Bx * Math.Cos(F.THETA * Math.PI / 180) + F.By * Math.Sin(F.THETA * Math.PI / 180))
+        myW = Math.Abs(F.Bx * Math.Cos(F.THETA * Math.PI / 180)) + Math.Abs(F.By * Math.Sin(F.THETA * Math.PI / 180))
 
         lineW = 4
         lineW = Math.Max(lineW, myW * 0.2 * SCLx)
