@@ -237,6 +237,7 @@ Partial Module MOD_Footings
                 Dim MySF As Double = ReturnPlanReactScale(MyN)
                 Dim MyPNRF As New Pen(Brushes.Black, 2)
                 DrawAllPlanReactions(g, MyN, MyG, MyXo, MyYo, LAT_RES, MyPNRF, MySF, MyI, DrawHelicalPileResults.ShowLocalReactions)
+                MyPNRF.Dispose()
             End If
 
 
@@ -262,6 +263,11 @@ Partial Module MOD_Footings
             If ShowPunchingChecks = True Then
                 DrawPunchingShearLines(g, MyG, MyXo, MyYo, Color.Red, MyN, ShowPunchingChecksTensionOnly)
             End If
+
+            MySB.Dispose()
+            PN.Dispose()
+            MyFontMD.Dispose()
+            wallX.Dispose()
 
         End Sub
 
@@ -314,6 +320,8 @@ Partial Module MOD_Footings
 
                 g.FillPath(myHatchB, X1)
                 g.DrawPath(Pens.Red, X1)
+                myHatchB.Dispose()
+                X1.Dispose()
 
                 ' The label goes at the mean of the perimeter vertices, not the true centroid. For
                 ' the points (0,0), (4,0), (4,2), (0,2) that is (2,1), and it is the text's
@@ -460,6 +468,10 @@ Partial Module MOD_Footings
                 g.DrawString(myTitle, MyFont, MyBrushT, MyX - 5, MyY - 20)
             Catch ex As Exception
             End Try
+            MyBL.Dispose()
+            Mybrush.Dispose()
+            MyFont.Dispose()
+            MyBrushT.Dispose()
 
         End Sub
 
