@@ -141,9 +141,9 @@ Partial Module MOD_Footings
                     n1yp = n2yp
                     Mag = Math.Round((F2(0) ^ 2 + F3(0) ^ 2) ^ 0.5, 3)
                     ' Unlabelled arrows are placed every 50 px, keeping 50 px clear of each end.
-                    ' The loop runs only when the span is at least 100 px. With ReverseX the end
-                    ' lies left of the start, so none are drawn.
-                    For I = n2xp + 50 To n1xp - 50 Step 50
+                    ' The loop runs only when the span is at least 100 px. The ends are ordered
+                    ' first, so a reversed axis still draws them.
+                    For I = Math.Min(n1xp, n2xp) + 50 To Math.Max(n1xp, n2xp) - 50 Step 50
                         DrawLeader(g, I, n1yp, Mag * SCLL, Math.PI / 2 - alpha, RES, 0, "", MyPEN, MyFont)
 
                     Next
@@ -151,6 +151,8 @@ Partial Module MOD_Footings
                 End If
             End If
 
+            MyPEN.Dispose()
+            MyBrush.Dispose()
 
         End Sub
 
@@ -176,9 +178,9 @@ Partial Module MOD_Footings
             For Each P As FootingPile In Piles
                 ' Scale sizing uses each pile's first stress point, index 0. Horizontal shear is
                 ' the plan magnitude, so VBOT_XX 30 and VBOT_YY 40 give 50. A quarter of the axial
-                ' force times cos(Angle) is added after the Max, so over several piles that term
-                ' builds up rather than being compared.
-                Vmax = Math.Max(Vmax, Math.Sqrt(P.MyPile.MyRes.StressPoints(MyN).PYpileRES(0).VBOT_XX ^ 2 + P.MyPile.MyRes.StressPoints(MyN).PYpileRES(0).VBOT_YY ^ 2)) + 0.25 * Math.Abs(Math.Cos(RAD(P.MyPile.MyPile.Angle)) * P.MyPile.MyRes.StressPoints(MyN).PYpileRES(0).Paxial)
+                ' force times cos(Angle) is added to each pile's shear before the Max, so piles
+                ' are compared on that sum.
+                Vmax = Math.Max(Vmax, Math.Sqrt(P.MyPile.MyRes.StressPoints(MyN).PYpileRES(0).VBOT_XX ^ 2 + P.MyPile.MyRes.StressPoints(MyN).PYpileRES(0).VBOT_YY ^ 2) + 0.25 * Math.Abs(Math.Cos(RAD(P.MyPile.MyPile.Angle)) * P.MyPile.MyRes.StressPoints(MyN).PYpileRES(0).Paxial))
             Next
 
             For Each s In RestrainSlabSprings
@@ -217,7 +219,7 @@ Partial Module MOD_Footings
                     ' footings are unaffected.
                     Try
                         For Each P As FootingPile In F.Piles
-                            Vmax = Math.Max(Vmax, Math.Sqrt(P.MyPile.MyRes.StressPoints(MySI).PYpileRES(0).VBOT_XX ^ 2 + P.MyPile.MyRes.StressPoints(MySI).PYpileRES(0).VBOT_YY ^ 2)) + 0.25 * Math.Abs(Math.Cos(RAD(P.MyPile.MyPile.Angle)) * P.MyPile.MyRes.StressPoints(MySI).PYpileRES(0).Paxial)
+                            Vmax = Math.Max(Vmax, Math.Sqrt(P.MyPile.MyRes.StressPoints(MySI).PYpileRES(0).VBOT_XX ^ 2 + P.MyPile.MyRes.StressPoints(MySI).PYpileRES(0).VBOT_YY ^ 2) + 0.25 * Math.Abs(Math.Cos(RAD(P.MyPile.MyPile.Angle)) * P.MyPile.MyRes.StressPoints(MySI).PYpileRES(0).Paxial))
                         Next
                     Catch ex As Exception
                     End Try
@@ -272,6 +274,8 @@ Partial Module MOD_Footings
             Dim MY2pen As New Pen(MyPen.Color, 2)
             MY2pen.DashStyle = Drawing2D.DashStyle.Dash
             g.DrawLine(MY2pen, xp1, yp1, xp2, yp2)
+            MY2pen.Dispose()
+            MyBrush.Dispose()
 
         End Sub
 
@@ -372,6 +376,8 @@ Partial Module MOD_Footings
             Dim LP As New Drawing2D.GraphicsPath
             LP.AddLines(pts)
             g.DrawPath(myP, LP)
+            LP.Dispose()
+            myP.Dispose()
 
         End Sub
 
@@ -445,6 +451,7 @@ Partial Module MOD_Footings
                 Catch ex As Exception
 
                 End Try
+                MyPEN.Dispose()
             Else
                 Dim MyPEN As New Pen(Color.OrangeRed)
                 MyPEN.DashStyle = Drawing2D.DashStyle.Dash
@@ -463,6 +470,7 @@ Partial Module MOD_Footings
                 Catch ex As Exception
 
                 End Try
+                MyPEN.Dispose()
 
             End If
         End Sub
@@ -480,6 +488,7 @@ Partial Module MOD_Footings
             Dim LP As New Drawing2D.GraphicsPath
             LP.AddLines(pts)
             g.DrawPath(MyPEN, LP)
+            LP.Dispose()
 
         End Sub
 
