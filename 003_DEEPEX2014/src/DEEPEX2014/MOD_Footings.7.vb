@@ -103,7 +103,7 @@ Partial Module MOD_Footings
                 SignCoeff(3) = 1
             ElseIf X >= FaceMaxX And WallClearance >= FaceMaxY Then
                 DMSide(0) = Math.Abs(X - FaceMinX)
-                DMEnd(0) = Math.Abs(FaceMinY - Y)
+                DMEnd(0) = Math.Abs(FaceMinY - WallClearance)
                 ZVert(0) = Me.z(nStage) - Z
                 SignCoeff(0) = 1
                 DMSide(1) = Math.Abs(X - FaceMinX)
@@ -186,7 +186,7 @@ Partial Module MOD_Footings
                 DMEnd(3) = Math.Abs(FaceMinY - WallClearance)
                 ZVert(3) = Me.z(nStage) - Z
                 SignCoeff(3) = 1
-            ElseIf X < FaceMinX And Y > FaceMinY And WallClearance < FaceMaxY Then
+            ElseIf X < FaceMinX And WallClearance > FaceMinY And WallClearance < FaceMaxY Then
                 DMSide(0) = Math.Abs(X - FaceMaxX)
                 DMEnd(0) = Math.Abs(FaceMinY - WallClearance)
                 ZVert(0) = Me.z(nStage) - Z
@@ -376,7 +376,7 @@ Partial Module MOD_Footings
             Dim bIsRectangular As Boolean = CBool(temp.ToString)
             resumeN11 = resumeN11 + temp.Length + 1
 
-            If IsRectangular() Then
+            If bIsRectangular Then
                 Shape = 0
             Else
                 Shape = 1
