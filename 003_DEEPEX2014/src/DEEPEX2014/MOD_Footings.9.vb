@@ -18,7 +18,7 @@ Partial Module MOD_Footings
 
             '<PRELIMINARY COMPUTATIONS GO HERE
 
-            tTAN2 = a_c_cotPHI * Math.Tan(FR) 'Project Mohr C Back to Zero Normal Stress
+            tTAN2 = a_c_cotPHI * Math.Tan(FR * Math.PI / 180.0#) 'Project Mohr C Back to Zero Normal Stress
             ' Load inclination in radians, with a_c_cotPHI added to the normal force. Example: Fx
             ' = 100, Nres = 400, a_c_cotPHI = 0 gives Atan(0.25) = 0.245. If Nres + a_c_cotPHI is
             ' 0 and Fx is not, the angle becomes Pi/2. If both are 0 it is NaN.
