@@ -68,7 +68,7 @@ Public Module MOD_GFRP_Material
             Me.fy = Nothing
             Dim m As Integer
             m = Me.DiamCombos.Count - 1
-            If m > 0 Then
+            If m >= 0 Then
                 ReDim Me.d(m)
                 ReDim Me.fy(m)
                 For i As Integer = 0 To m
