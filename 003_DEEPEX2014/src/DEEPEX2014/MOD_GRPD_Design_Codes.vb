@@ -140,7 +140,7 @@ Module MOD_GRPD_Design_Codes
                 ' θ comes from half the pitch over d. For S = 4 and d = 20, θ ≈ 5.71° and sin θ +
                 ' cos θ ≈ 1.09, so spirals give slightly more than hoops.
                 theta = Math.Atan(0.5 * S / d)
-                MyXML.Add_TwoParameterFraction("Spiral reinfocement step v", "", "0.5 S", "v", "d", "", Math.Round(0.5 * S / d), " ")
+                MyXML.Add_TwoParameterFraction("Spiral reinfocement step v", "", "0.5 S", "v", "d", "", Math.Round(0.5 * S / d, 3), " ")
                 MyXML.Add_SimpleEqual(GREEK_THETA, "", "atan(v)", Math.Round(theta * 180 / Math.PI, 3) & " degrees")
                 Vs_COL = Av * Fy * (Math.Sin(theta) + Math.Cos(theta)) * d / S
                 Vs_COL = (Vs_COL) * MyI.ConvFY
@@ -361,7 +361,7 @@ Module MOD_GRPD_Design_Codes
             Dim fyf As Double
             Dim LRFD As Boolean = True
             Dim IsINground As Boolean = True
-            fyf = Fy * Return_PHI_MAT(LRFD, IsINground)
+            fyf = Fy * Return_PHI_MAT(Not LRFD, IsINground)
 
 
             If (MyI.UnitSystem > 1) Then

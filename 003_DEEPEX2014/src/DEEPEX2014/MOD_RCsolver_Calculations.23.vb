@@ -264,7 +264,7 @@ label_LR_13_5_82_C:
                 Theta = Math.Atan(0.5 * S / d)
                 ' For Theta = atan(0.5 S / d), S = 4 in and d = 30 in give 3.81 degrees and sin +
                 ' cos = 1.064, about 6% above the straight-bar Vs.
-                MyXML.Add_TwoParameterFraction("Spiral reinfocement step v", , "0.5 S", "v", "d", , Math.Round(0.5 * S / d), " ")
+                MyXML.Add_TwoParameterFraction("Spiral reinfocement step v", , "0.5 S", "v", "d", , Math.Round(0.5 * S / d, 3), " ")
                 MyXML.Add_SimpleEqual(GREEK_THETA, , "atan(v)", Math.Round(Theta * 180 / Math.PI, 3) & " degrees")
 
                 Vs = (Av * Fy * (Math.Sin(Theta) + Math.Cos(Theta)) * d) / S

@@ -255,7 +255,7 @@ SetResult:
                 ' Pitch angle from half the pitch over d. s = 10 cm and d = 40 cm give atan(0.125)
                 ' = 7.13 degrees, and sin + cos = 0.124 + 0.992 = 1.116.
                 Angle = Math.Atan(0.5 * S / d)
-                MyXML.Add_TwoParameterFraction("Spiral reinfocement step v", "", "0.5 S", "v", "d", "", Math.Round(0.5 * S / d), " ")
+                MyXML.Add_TwoParameterFraction("Spiral reinfocement step v", "", "0.5 S", "v", "d", "", Math.Round(0.5 * S / d, 3), " ")
                 MyXML.Add_SimpleEqual(GREEK_THETA, "", "atan(v)", Math.Round(Angle * 180.0# / Math.PI, 3) & " degrees")
                 Vs = (Av * Fy * (Math.Sin(Angle) + Math.Cos(Angle))) * d / S
                 MyXML.Add_FractionTwoByOne("V", "s", "d A", "v.st", "", "F", "yv", "", "S", "v", "", Math.Round(Vs, MyI.RoundF), MyI.UnitF + " (spiral reinforcement 40.4.c)")
