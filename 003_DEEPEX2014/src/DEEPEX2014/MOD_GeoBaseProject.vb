@@ -82,7 +82,7 @@ Module MOD_GeoBaseProject
 
         Public Sub WriteToXML(ByRef x As XmlWriter, ByRef ID As String)
             x.WriteStartElement("GeoBaseProjectInfo")
-            x.WriteStartAttribute("ID", ID)
+            x.WriteAttributeString("ID", ID)
             x.WriteElementString("Name", Name)
             x.WriteElementString("ProjectID", ProjectID)
             x.WriteElementString("DatabaseProjectID", DatabaseProjectID)
@@ -235,7 +235,7 @@ Module MOD_GeoBaseProject
 
         Public Sub WriteToXML(ByRef x As XmlWriter, ByRef ID As String)
             x.WriteStartElement("TestSummaryInfo")
-            x.WriteStartAttribute("ID", ID)
+            x.WriteAttributeString("ID", ID)
             ' Only the type code is stored. NumberOfTests is not saved, so it reads back as 0.
             x.WriteElementString("TEST_TYPE", TEST_TYPE)
             x.WriteEndElement()
