@@ -41,7 +41,7 @@ Module MOD_GeotechTest
 
 
             x.WriteStartElement("GeoRef")
-            x.WriteStartAttribute("ID", ID)
+            x.WriteAttributeString("ID", ID)
 
             x.WriteElementString("x", Me.x)
             x.WriteElementString("y", y)
@@ -473,7 +473,7 @@ Module MOD_GeotechTest
         Public Shared Sub WriteSoilInputValToXML(ByRef x As System.Xml.XmlWriter, ByRef inp As MOD_SoilStatPoint.SoilInputVal, ByRef ID As String)
 
             x.WriteStartElement("InputVal")
-            x.WriteStartAttribute("ID", ID)
+            x.WriteAttributeString("ID", ID)
             x.WriteElementString("Type", inp.Type)
             x.WriteElementString("val", inp.val)
             x.WriteEndElement()

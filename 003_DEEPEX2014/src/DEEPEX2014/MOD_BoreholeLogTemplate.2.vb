@@ -217,7 +217,7 @@ Partial Module MOD_BoreholeLogTemplate
         ''' </summary>
         Public Sub WriteToXML(ByRef w As XmlWriter, ByRef ID As String)
             w.WriteStartElement("BoreholeColumn")
-            w.WriteStartAttribute("ID", ID)
+            w.WriteAttributeString("ID", ID)
             ' Integers and Booleans are written as their string forms ("True"/"False"), and
             ' ReadXML converts the text back.
             w.WriteElementString("Type", Type) 'type of element (depth, descriptions, counts, tests)

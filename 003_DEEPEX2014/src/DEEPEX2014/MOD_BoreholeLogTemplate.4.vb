@@ -330,7 +330,7 @@ Partial Module MOD_BoreholeLogTemplate
 
 		Public Sub WriteToXML(ByRef w As XmlWriter, ByRef ID As String)
 			w.WriteStartElement("HeaderBox")
-			w.WriteStartAttribute("ID", ID)
+			w.WriteAttributeString("ID", ID)
 			w.WriteElementString("X", Rect.X)
 			w.WriteElementString("Y", Rect.Y)
 			w.WriteElementString("Width", Rect.Width)

@@ -95,7 +95,7 @@ Partial Module MOD_BoreholeLogTemplate
 
         Public Sub WriteToXML(ByRef w As Xml.XmlWriter, ByRef ID As String)
             w.WriteStartElement("BoreholeColumnAxisSetting")
-            w.WriteStartAttribute("ID", ID)
+            w.WriteAttributeString("ID", ID)
             w.WriteElementString("Type", Type)
             w.WriteElementString("SubType", SubType)
             w.WriteElementString("AutoScale", AutoScale)
@@ -287,7 +287,7 @@ Public Module MOD_BoreholeSample
         ''' </summary>
         Public Sub WriteToXML(ByRef w As Xml.XmlWriter, ByRef id As String)
             w.WriteStartElement("BoreholeSample")
-            w.WriteStartAttribute("ID", id)
+            w.WriteAttributeString("ID", id)
             w.WriteElementString("Name", Name)
             w.WriteElementString("StartDepth", StartDepth)
             w.WriteElementString("EndDepth", EndDepth)

@@ -240,7 +240,7 @@ Partial Module MOD_BoreholeLogTemplate
 
         Public Shared Sub WriteTemplatesToXML(ByRef w As XmlWriter, ByRef ID As String, ByRef t As List(Of BoreholeLogTemplate))
             w.WriteStartElement("BoreholeTemplates")
-            w.WriteStartAttribute("ID", ID)
+            w.WriteAttributeString("ID", ID)
             ' Each template is written with the same ID as the enclosing element.
             For Each b As BoreholeLogTemplate In t
                 b.WriteToXML(w, ID)
@@ -288,7 +288,7 @@ Partial Module MOD_BoreholeLogTemplate
             Else
                 w.WriteStartElement(OverRideStartElement)
             End If
-            w.WriteStartAttribute("ID", ID)
+            w.WriteAttributeString("ID", ID)
             w.WriteElementString("Name", Name)
             w.WriteElementString("DepthAxisStyle", DepthAxisStyle)
             w.WriteElementString("DepthStep", DepthStep)

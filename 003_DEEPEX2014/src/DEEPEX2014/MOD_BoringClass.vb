@@ -1110,7 +1110,7 @@ Public Module MOD_BoringClass
             P = -1
             ' Remarks are wrapped in a single Remarks element; both readers look for GeoNote
             ' children inside it.
-            w.WriteStartElement("Remarks") : w.WriteStartAttribute("ID", "ALL")
+            w.WriteStartElement("Remarks") : w.WriteAttributeString("ID", "ALL")
             For Each R In Remarks
                 P += 1
                 R.WriteToXML(w, P)
@@ -1439,7 +1439,7 @@ Public Module MOD_BoringClass
         End Sub
         Public Sub WriteToXML(ByRef w As XmlWriter, ByRef ID As String)
             w.WriteStartElement("SoilLayer")
-            w.WriteStartAttribute("ID", ID)
+            w.WriteAttributeString("ID", ID)
 
             w.WriteElementString("EL", EL)
             w.WriteElementString("LayerIndx", LayerIndx)

@@ -92,7 +92,7 @@ Module MOD_ConsolidationTests
 
         Sub WriteToXML(ByRef w As XmlWriter, ByRef ID As String)
             w.WriteStartElement("ConsolidationRawData")
-            w.WriteStartAttribute("ID", ID)
+            w.WriteAttributeString("ID", ID)
 
             w.WriteElementString("DeflectionUnits", DeflectionUnits)
 
@@ -300,7 +300,7 @@ Module MOD_ConsolidationTests
 
         Sub WriteToXML(ByRef w As XmlWriter, ByRef ID As String)
             w.WriteStartElement("ConsolidationReadingPT")
-            w.WriteStartAttribute("ID", ID)
+            w.WriteAttributeString("ID", ID)
 
             w.WriteElementString("Stress", Stress)
             w.WriteElementString("Cumulative_Deflection", Cumulative_Deflection)

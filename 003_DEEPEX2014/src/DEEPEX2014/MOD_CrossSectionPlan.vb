@@ -129,7 +129,7 @@ Public Module MOD_CrossSectionPlan
 
         Public Shared Sub WriteListToXML(ByRef w As XmlWriter, ByRef s As List(Of CrossSectionPlan), ByRef DescribeList As String, ByRef ID As String)
             w.WriteStartElement(DescribeList)
-            w.WriteStartAttribute("ID", ID)
+            w.WriteAttributeString("ID", ID)
             Dim ind As Integer = -1
             For Each P As CrossSectionPlan In s
                 ind += 1
@@ -165,7 +165,7 @@ Public Module MOD_CrossSectionPlan
         ''' </summary>
         Public Sub WriteToXML(ByRef w As XmlWriter, ByRef ID As String)
             w.WriteStartElement("CrossSectionPlan")
-            w.WriteStartAttribute("ID", ID)
+            w.WriteAttributeString("ID", ID)
             w.WriteElementString("Name", Name)
             w.WriteElementString("Tag", Tag)
             w.WriteElementString("SearchWidth", SearchWidth)
@@ -1904,7 +1904,7 @@ Public Module MOD_CrossSectionPlan
         Public z As Double
         Public Sub WriteToXML(ByRef w As XmlWriter, ByRef ID As String)
             w.WriteStartElement("CrossSectionItem")
-            w.WriteStartAttribute("ID", ID)
+            w.WriteAttributeString("ID", ID)
             w.WriteElementString("ItemType", ItemType)
             w.WriteElementString("Index", Index)
             w.WriteElementString("x", x)
@@ -2081,7 +2081,7 @@ Public Module MOD_CrossSectionPlan
         End Sub
         Public Sub WriteToXML(ByRef w As XmlWriter, ByRef ID As String)
             w.WriteStartElement("DrawFenceObject")
-            w.WriteStartAttribute("Id", ID)
+            w.WriteAttributeString("Id", ID)
             w.WriteElementString("ItemName", Me.ItemName)
             w.WriteElementString("SoilDBId", Me.SoilDBId)
             w.WriteElementString("SoilIndex", Me.SoilIndex)

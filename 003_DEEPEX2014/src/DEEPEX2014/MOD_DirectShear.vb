@@ -57,7 +57,7 @@ Module MOD_DirectShear
         ''' </summary>
         Public Sub WriteToXML(ByRef w As Xml.XmlWriter, ByRef ID As String)
             w.WriteStartElement("DirectShearTest")
-            w.WriteStartAttribute("ID", ID)
+            w.WriteAttributeString("ID", ID)
 
             w.WriteElementString("UnitSystem", UnitSystem)
 
@@ -214,7 +214,7 @@ Module MOD_DirectShear
         End Function
         Public Sub WriteToXML(ByRef w As Xml.XmlWriter, ByRef ID As String)
             w.WriteStartElement("DirectShearReading")
-            w.WriteStartAttribute("ID", ID)
+            w.WriteAttributeString("ID", ID)
 
             w.WriteElementString("DX", DX)
             w.WriteElementString("Relative_DX", Relative_DX)

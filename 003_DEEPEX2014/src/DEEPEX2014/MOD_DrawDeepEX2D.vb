@@ -82,7 +82,7 @@ Partial Module MOD_DrawDeepEX2D
         ''' is the node list that ReadXML expects.
         ''' </summary>
         Public Overloads Shared Sub WriteToXML(ByRef w As Xml.XmlWriter, ByRef ID As String, Optional ByRef GENNAME As String = "DrawDeepEX2D")
-            w.WriteStartElement(GENNAME) : w.WriteStartAttribute("ID", ID)
+            w.WriteStartElement(GENNAME) : w.WriteAttributeString("ID", ID)
             w.WriteElementString("GIF_Image_Width", GIF_Image_Width)
             w.WriteElementString("GIF_Image_Height", GIF_Image_Height)
             w.WriteElementString("GIF_Image_Delay", GIF_Image_Delay)

@@ -171,7 +171,7 @@ Module MOD_GeoTestProject
 		''' <param name="ID"></param>
 		Public Sub WriteToXML(ByRef x As XmlWriter, ByRef ID As String)
 			x.WriteStartElement("GeoBaseProject")
-			x.WriteStartAttribute("ID", ID)
+			x.WriteAttributeString("ID", ID)
 			' These element names must match the Case labels in ReadFromXML, or that list is
 			' silently dropped on load.
 			WriteTestList(x, AtterbergLimits, "AtterbergLimitTests")
@@ -191,7 +191,7 @@ Module MOD_GeoTestProject
 
 		Public Sub WriteTestList(ByRef x As XmlWriter, ByRef TL As List(Of MOD_GeotechTest.GeotechTest), ByRef TestDescribe As String)
 			x.WriteStartElement(TestDescribe)
-			x.WriteStartAttribute("ID", TestDescribe)
+			x.WriteAttributeString("ID", TestDescribe)
 			' Starts at -1 so the first test is written with ID 0; IDs are list positions, not
 			' stored test numbers.
 			Dim InID As Integer = -1

@@ -336,7 +336,7 @@ Partial Module MOD_InclinoViewer
 
         Shared Sub WriteArrayToXML(ByRef w As System.Xml.XmlTextWriter, ByRef GENNAME As String, ByRef M() As WarningLevel)
             w.WriteStartElement(GENNAME)
-            w.WriteStartAttribute("ID", "Array")
+            w.WriteAttributeString("ID", "Array")
 
             Dim Upper As Integer = -1
             If Not M Is Nothing Then

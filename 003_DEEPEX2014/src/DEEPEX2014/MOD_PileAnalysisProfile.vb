@@ -127,7 +127,7 @@ Module MOD_PIleAnalysisProfile
 
         Public Shared Sub WriteXMLlist(ByRef w As Xml.XmlWriter, ByRef GENNAME As String, ByRef L As List(Of PileAnalysisProfile))
             w.WriteStartElement(GENNAME)
-            w.WriteStartAttribute("ID", "List")
+            w.WriteAttributeString("ID", "List")
             ' Starts at -1 so the profiles are given IDs 0, 1, 2 in list order.
             Dim cnt As Integer = -1
             ' A Nothing list still writes the wrapper element, with no profiles inside it.
@@ -156,7 +156,7 @@ Module MOD_PIleAnalysisProfile
         End Sub
         Public Sub WriteToXML(ByRef w As Xml.XmlWriter, ByRef ID As String)
             w.WriteStartElement("PileAnalysisProfile")
-            w.WriteStartAttribute("ID", ID)
+            w.WriteAttributeString("ID", ID)
             w.WriteElementString("Name", Name)
 
             Call MOD_XML.WriteIntegerListToXML(w, "PileInstallMethods", PileInstallMethods, "LIST")

@@ -289,7 +289,7 @@ Partial Public Module MOD_ProjectManagement
         If C.Crews IsNot Nothing Then
 
             ''--------------------------------------------------------
-            w.WriteStartElement("GeneralCrews") : w.WriteStartAttribute("ID", "array")
+            w.WriteStartElement("GeneralCrews") : w.WriteAttributeString("ID", "array")
             Dim n As Integer
             n = C.Crews.GetUpperBound(0)
             ' Number holds the upper bound, not the count, and it must come before the crews

@@ -117,7 +117,7 @@ Module MOD_RiskRatingClass
         Public Sub WriteToXML(ByRef x As System.Xml.XmlWriter, ByRef ID As String)
 
             x.WriteStartElement("PileRiskRating")
-            x.WriteStartAttribute("ID", ID)
+            x.WriteAttributeString("ID", ID)
             ' The values are turned into text by implicit conversion with the current culture.
             ' ReadFromXML parses them the same way, so a round trip relies on matching culture
             ' settings.

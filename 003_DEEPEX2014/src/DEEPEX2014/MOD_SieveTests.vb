@@ -45,7 +45,7 @@ Module MOD_SieveTests
             ' Starts at -1 so the first line gets ID 0, the second 1, and so on.
             Dim i As Integer = -1
             w.WriteStartElement("SieveTestRawData")
-            w.WriteStartAttribute("ID", ID)
+            w.WriteAttributeString("ID", ID)
 
             ' Double, Integer and Boolean members are always written, so 0 or False is saved as a
             ' value and not left out.
@@ -205,7 +205,7 @@ Module MOD_SieveTests
 
         Public Sub WriteToXML(ByRef w As Xml.XmlWriter, ByRef ID As String)
             w.WriteStartElement("SieveLineData")
-            w.WriteStartAttribute("ID", ID)
+            w.WriteAttributeString("ID", ID)
 
             w.WriteElementString("SieveSizemm", SieveSizemm)
             w.WriteElementString("SieveName", SieveName)

@@ -322,7 +322,7 @@ Partial Module MOD_SoilReinforcement
         ''' gives an empty list element.
         ''' </summary>
         Shared Sub WriteXMLLIST(ByRef w As Xml.XmlWriter, ByRef L As List(Of SoilReinforcement), ByRef ID As String, Optional ByVal GENNAME As String = "SOILREINFORCEMENTLIST")
-            w.WriteStartElement(GENNAME) : w.WriteStartAttribute("ID", ID) 'write list start
+            w.WriteStartElement(GENNAME) : w.WriteAttributeString("ID", ID) 'write list start
             Dim i As Integer
 
             If L IsNot Nothing Then
@@ -355,7 +355,7 @@ Partial Module MOD_SoilReinforcement
         ''' Element names must match the Case labels in ReadXML.
         ''' </summary>
         Sub WriteToXML(ByRef w As Xml.XmlWriter, ByRef ID As String, Optional ByVal GENNAME As String = "SOILREINFORCEMENT")
-            w.WriteStartElement(GENNAME) : w.WriteStartAttribute("ID", ID) 'write list start
+            w.WriteStartElement(GENNAME) : w.WriteAttributeString("ID", ID) 'write list start
             w.WriteElementString("Name", Name)
             w.WriteElementString("Type", Type)
             w.WriteElementString("Lfree", Lfree)

@@ -465,7 +465,7 @@ MyNEXT:
         Public Shared Sub WriteXMLlist(ByRef w As XmlWriter, ByRef GENNAME As String, ByRef L As List(Of SoilZone))
             ' Zones are written as children numbered from 0 in their ID attribute, under an
             ' element named GENNAME.
-            w.WriteStartElement(GENNAME) : w.WriteStartAttribute("ID", "List") : Dim k As Integer = -1
+            w.WriteStartElement(GENNAME) : w.WriteAttributeString("ID", "List") : Dim k As Integer = -1
             For Each V As SoilZone In L
                 k = k + 1 : V.WriteToXML(w, k)
             Next
@@ -486,7 +486,7 @@ MyNEXT:
             Next
         End Sub
         Public Sub WriteToXML(ByRef w As XmlWriter, ByRef ID As String)
-            w.WriteStartElement("SoilZone") : w.WriteStartAttribute("ID", ID)
+            w.WriteStartElement("SoilZone") : w.WriteAttributeString("ID", ID)
 
             w.WriteElementString("Name", Name)
             WriteDpointListToXML(w, PT, "PT", "List")
@@ -807,14 +807,14 @@ MyNEXT:
             Return S
         End Function
         Public Shared Sub WriteXMLlist(ByRef w As XmlWriter, ByRef L As List(Of SoilZoneStageProperties), ByRef GENNAME As String)
-            w.WriteStartElement(GENNAME) : w.WriteStartAttribute("ID", "List") : Dim k As Integer = -1
+            w.WriteStartElement(GENNAME) : w.WriteAttributeString("ID", "List") : Dim k As Integer = -1
             For Each V As SoilZoneStageProperties In L
                 k = k + 1 : V.WriteToXML(w, k)
             Next
             w.WriteEndElement()
         End Sub
         Public Sub WriteToXML(ByRef w As XmlWriter, ByRef ID As String)
-            w.WriteStartElement("SoilZoneStageProperties") : w.WriteStartAttribute("ID", ID)
+            w.WriteStartElement("SoilZoneStageProperties") : w.WriteAttributeString("ID", ID)
             w.WriteElementString("MyStage", MyStage)
             w.WriteElementString("SoilIndex", SoilIndex)
             w.WriteElementString("OCR", OCR)
@@ -1116,7 +1116,7 @@ MyNEXT:
         'XML
         '----------------------
         Public Shared Sub WriteXMLlist(ByRef w As XmlWriter, ByRef GENNAME As String, ByRef L As List(Of SoilZone3D))
-            w.WriteStartElement(GENNAME) : w.WriteStartAttribute("ID", "List")
+            w.WriteStartElement(GENNAME) : w.WriteAttributeString("ID", "List")
             ' Saving the counter keeps tags issued after loading clear of the saved ones.
             w.WriteElementString("NextItemTagCounter", NextItemTagCounter)
             Dim k As Integer = -1
@@ -1144,7 +1144,7 @@ MyNEXT:
             Next
         End Sub
         Public Sub WriteToXML(ByRef w As XmlWriter, ByRef ID As String)
-            w.WriteStartElement("SoilZone3D") : w.WriteStartAttribute("ID", ID)
+            w.WriteStartElement("SoilZone3D") : w.WriteAttributeString("ID", ID)
             w.WriteElementString("TAG", TAG)
             w.WriteElementString("Name", Name)
             w.WriteElementString("TYPE", TYPE)

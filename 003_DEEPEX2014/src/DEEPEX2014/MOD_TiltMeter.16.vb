@@ -549,7 +549,7 @@ Partial Module MOD_TiltMeter
 
         Public Shared Sub WriteXMLlist(ByRef w As XmlWriter, ByRef GENNAME As String, ByRef ID As String, ByRef L As List(Of SensorChannel))
             w.WriteStartElement(GENNAME) 'ie. List of Users
-            w.WriteStartAttribute("ID", ID)
+            w.WriteAttributeString("ID", ID)
             'numbers of members 
             w.WriteElementString("Items", L.Count)
             Dim iSaved As Integer = -1

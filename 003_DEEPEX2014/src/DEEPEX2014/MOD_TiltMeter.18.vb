@@ -47,7 +47,7 @@ Partial Module MOD_TiltMeter
 
         Public Shared Sub WriteListToXML(ByRef w As Xml.XmlWriter, ByRef GENNAME As String, ByRef ID As String, ByRef L As List(Of SensorDataPoint))
             w.WriteStartElement(GENNAME)
-            w.WriteStartAttribute("ID", ID)
+            w.WriteAttributeString("ID", ID)
             ' Starting at -1 gives the first point ID 0, so IDs are list positions rather than
             ' stable keys.
             Dim c As Integer = -1

@@ -285,7 +285,7 @@ Module MOD_Triaxial
         Sub WriteToXML(ByRef w As System.Xml.XmlWriter, ByRef ID As String)
 
             w.WriteStartElement("TriaxialTestData")
-            w.WriteStartAttribute("ID", ID)
+            w.WriteAttributeString("ID", ID)
             Dim D0 As New TriaxialTest
 
 
@@ -3166,7 +3166,7 @@ Module MOD_Triaxial
 
             w.WriteStartElement("TriaxialStrengthEstimateSettings")
 
-            w.WriteStartAttribute("ID", ID)  ' Now Write the attribute.
+            w.WriteAttributeString("ID", ID)  ' Now Write the attribute.
 
             Dim s As Integer = -1
             For Each t As TriaxialStrengthEstimateSettings In TL
@@ -3197,7 +3197,7 @@ Module MOD_Triaxial
         Sub WriteToXML(ByRef w As System.Xml.XmlWriter, ByRef ID As String)
 
             w.WriteStartElement("TriaxialStrengthEstimateSetting")
-            w.WriteStartAttribute("ID", ID)
+            w.WriteAttributeString("ID", ID)
 
             w.WriteElementString("Name", Name)
             w.WriteElementString("CF_Type", CF_Type)
