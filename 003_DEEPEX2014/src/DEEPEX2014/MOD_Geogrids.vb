@@ -252,6 +252,7 @@ Public Module MOD_Geogrids
             Ac = CDbl(GetTextToCharNew(e1, nST, D))
             Anet = CDbl(GetTextToCharNew(e1, nST, D))
             LLL = CBool(GetTextToCharNew(e1, nST, D))
+            If LLL Then SteelStripType = TypeSteelGrid
             N_of_bars = CInt(GetTextToCharNew(e1, nST, D))
             R.D = CDbl(GetTextToCharNew(e1, nST, D))
             Rebar_mat_index = CInt(GetTextToCharNew(e1, nST, D))
@@ -422,7 +423,7 @@ Public Module MOD_Geogrids
                 Dim Aorg As Double = Math.Pow(R.D, 2)
                 Dim newArea As Double = Math.Pow(Math.Max(R.D - 2 * tLoss, 0), 2)
 
-                Dim R1 As Double = Aorg / newArea
+                Dim R1 As Double = newArea / Aorg
                 Dim Atot As Double = Anet * R1
                 Return Atot
             Else
@@ -455,9 +456,9 @@ Public Module MOD_Geogrids
                 Dim newArea As Double = Math.Pow(Math.Max(R.D - 2 * tLoss, 0), 2)
                 MyXML.Add_TwoParameterFractionExtended("A", "t", Mod_Math.GREEK_PI & " (D.bar - t.loss)", "", "2", "4", "", "", CStr(Math.Round(newArea, 4)), " final bar area")
 
-                Dim R1 As Double = Aorg / newArea
+                Dim R1 As Double = newArea / Aorg
                 Dim Atot As Double = Anet * R1
-                MyXML.Add_FractionTwoByOne("A", "st.des", "", "A", "o", "A", "net", "", "A", "t", "", CStr(Math.Round(Atot, iRR)), " adjusted area for corrosion loss")
+                MyXML.Add_FractionTwoByOne("A", "st.des", "", "A", "t", "A", "net", "", "A", "o", "", CStr(Math.Round(Atot, iRR)), " adjusted area for corrosion loss")
                 Return Atot
             Else
                 Dim TT As Double = Math.Max(Ec - 2 * tLoss, 0)
