@@ -27,7 +27,7 @@ Public Module MOD_GeologicalUnit
 
         Public Sub WriteToXML(ByRef w As System.Xml.XmlWriter, ByRef ID As String)
             w.WriteStartElement("GeologicalUnit")
-            w.WriteStartAttribute("ID", ID)
+            w.WriteAttributeString("ID", ID)
             ' Numbers go through VB's implicit string conversion here and back in ReadXML, so both
             ' sides must use the same conversion.
             w.WriteElementString("StartDepth", StartDepth)
@@ -112,6 +112,8 @@ Public Module MOD_GeologicalUnit
             g.StartDepth = StartDepth
             g.UnitVerticalDescription = UnitVerticalDescription
             g.ClassType.AddRange(ClassType)
+            g.ForeColor = ForeColor
+            g.BackColor = BackColor
             If Me.MaterialHatchTag IsNot Nothing Then
                 g.MaterialHatchTag = Me.MaterialHatchTag.ToString
             End If
@@ -233,7 +235,7 @@ Public Module MOD_GeologicalUnit
         Public Sub WriteToXML(ByRef w As System.Xml.XmlWriter, ByRef ID As String)
 
             w.WriteStartElement("GeoNote")
-            w.WriteStartAttribute("ID", ID)
+            w.WriteAttributeString("ID", ID)
 
             w.WriteElementString("Depth", Depth)
             w.WriteElementString("Note", Note)
