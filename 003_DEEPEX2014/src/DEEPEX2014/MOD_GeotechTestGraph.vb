@@ -75,19 +75,19 @@ Module MOD_GeotechTestGraph
             Dim MyXmin As Double
 
             ' A zero maximum would make the X span zero and ScaleX infinite. The 50 fallback gives
-            ' a 0 to 50 axis instead.
+            ' a 0 to 60 axis instead.
             If MyXmax = 0 Then MyXmax = 50
 
             With MyGR
 
                 ' MyXmin is still 0 here, so the X axis always starts at zero.
                 .Xmin = MyXmin
-                .Xmax = MyXmax
 
                 'majors are multiples
                 Dim XGridDis As Double = 10
 
                 MyXmax = (Int(MyXmax / XGridDis) + 1) * XGridDis 'max+1 grid
+                .Xmax = MyXmax
                 MyXmin = 0
 
                 'Compute x pixel
@@ -178,19 +178,20 @@ Module MOD_GeotechTestGraph
             Dim MyXmax As Double = GeotechTest.ReturnMaxValInput(TL, GeotechTestType.OCR)
             Dim MyXmin As Double = 1
 
-            ' With Xmin at 1, the fallback of 3 gives a 1 to 3 axis when the maximum comes back as
+            ' With Xmin at 1, the fallback of 3 gives a 1 to 4 axis when the maximum comes back as
             ' zero.
             If MyXmax = 0 Then MyXmax = 3
 
             With MyGR
 
                 .Xmin = MyXmin
-                .Xmax = MyXmax
 
                 'majors are multiples
                 Dim XGridDis As Double = 1
 
                 MyXmax = (Int(MyXmax / XGridDis) + 1) * XGridDis 'max+1 grid
+                If MyXmax <= .Xmin Then MyXmax = .Xmin + XGridDis
+                .Xmax = MyXmax
                 MyXmin = 0
 
                 'Compute x pixel
