@@ -261,9 +261,9 @@ Public Class EABmethods
         If iSF < 0 Then Exit Sub
 
         m = LSUP.Count - 1
-        ' With four supports the lower point is the last support (position 3). The sheet pile case
-        ' uses position 2 instead.
-        If LSUP.Count = 4 Then m = 3
+        ' With four supports the lower point is the second-to-last support (position 2), as in the
+        ' sheet pile case.
+        If LSUP.Count = 4 Then m = 2
         Dim SPTB_Z As Double = DS.Supports(LSUP(m)).Z
 
         iSPO = MOD_Walls.Find_iAtEL(MyW, DS.Supports(iSF).Z)
