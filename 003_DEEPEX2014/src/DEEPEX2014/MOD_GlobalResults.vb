@@ -474,7 +474,7 @@ nextiW:
                     Next
                     Continue For
 nextiW:
-                    IPAR = DS.WallElements(iW).WallProperty(DS.WallElements(iW).iST_STRmaxM)
+                    IPAR = DS.WallElements(iW).WallProperty(DS.WallElements(iW).iST_STRmaxV)
                     S = P3.WallSections(IPAR).S
                     R.Vcap.CheckResult(R.Vcap, 0.0#, DS.WallElements(iW).VcapCritL / S, DS_Index, DS.WallElements(iW).WallIndex, DS.WallElements(iW).i_STRmaxV, False, DS.WallElements(iW).iST_STRmaxV, DS.WallElements(iW).iST_STRmaxV, True)
                     R.Vcap.CheckResult(R.Vcap, 0.0#, DS.WallElements(iW).VcapCritR / S, DS_Index, DS.WallElements(iW).WallIndex, DS.WallElements(iW).i_STRmaxV, False, DS.WallElements(iW).iST_STRmaxV, DS.WallElements(iW).iST_STRmaxV, True)
@@ -820,7 +820,7 @@ nextiW:
                     For iST = 0 To DS.GetNumberOfStages
                         ' This jump leaves the support out entirely, before its activity is
                         ' tested.
-                        If DS.Staging(0).S(iSup).IsCalculated = False Then GoTo NXTsup
+                        If DS.Staging(0).S(iST).IsCalculated = False Then GoTo NXTsup
                         If DS.Supports(iSup).IsActive(iST) = True Then
                             CheckB = True
                             Exit For
@@ -853,7 +853,7 @@ NXTsup:
                 For iSup = 0 To DS.Supports.Count - 1
                     CheckB = False
                     For iST = 0 To DS.GetNumberOfStages
-                        If DS.Staging(0).S(iSup).IsCalculated = False Then GoTo NXTsup
+                        If DS.Staging(0).S(iST).IsCalculated = False Then GoTo NXTsup
                         If DS.Supports(iSup).IsActive(iST) = True Then
                             CheckB = True
                             Exit For
@@ -887,8 +887,8 @@ NXTsup:
                 For iSup = 0 To DS.Supports.Count - 1
                     CheckB = False
                     If DS.Supports(iSup).Type = 4 Or DS.Supports(iSup).Type = 5 Then GoTo NXTsup
-                    If DS.Staging(0).S(iSup).IsCalculated = False Then GoTo NXTsup
                     For iST = 0 To DS.GetNumberOfStages
+                        If DS.Staging(0).S(iST).IsCalculated = False Then GoTo NXTsup
                         If DS.Supports(iSup).IsActive(iST) = True Then
                             CheckB = True
                             Exit For
@@ -930,7 +930,7 @@ NXTsup:
                     End If
                     If DS.Supports(iSup).Type = 0 OrElse (DS.Supports(iSup).Type = 2 And DS.Supports(iSup).IsPile) Then
                         For iST = 0 To DS.GetNumberOfStages
-                            If DS.Staging(0).S(iSup).IsCalculated = False Then GoTo NXTsup
+                            If DS.Staging(0).S(iST).IsCalculated = False Then GoTo NXTsup
                             If DS.Supports(iSup).IsActive(iST) = True Then
                                 CheckB = True
                                 Exit For
@@ -961,7 +961,7 @@ NXTsup:
                     CheckB = False
                     If DS.Supports(iSup).Type = 4 Or DS.Supports(iSup).Type = 5 Then GoTo NXTsup
                     For iST = 0 To DS.GetNumberOfStages
-                        If DS.Staging(0).S(iSup).IsCalculated = False Then GoTo NXTsup
+                        If DS.Staging(0).S(iST).IsCalculated = False Then GoTo NXTsup
                         If DS.Supports(iSup).IsActive(iST) = True Then
                             CheckB = True
                             Exit For
@@ -993,7 +993,7 @@ NXTsup:
                     R.ISupportR(iSup).Type = 0
                     CheckB = False
                     For iST = 0 To DS.GetNumberOfStages
-                        If DS.Staging(0).S(iSup).IsCalculated = False Then GoTo NXTsup
+                        If DS.Staging(0).S(iST).IsCalculated = False Then GoTo NXTsup
                         If DS.Supports(iSup).IsActive(iST) = True Then
                             CheckB = True
                             Exit For
@@ -1023,7 +1023,7 @@ NXTsup:
                     R.ISupportRL(iSup).Type = 0
                     CheckB = False
                     For iST = 0 To DS.GetNumberOfStages
-                        If DS.Staging(0).S(iSup).IsCalculated = False Then GoTo NXTsup
+                        If DS.Staging(0).S(iST).IsCalculated = False Then GoTo NXTsup
                         If DS.Supports(iSup).IsActive(iST) = True Then
                             CheckB = True
                             Exit For
@@ -1055,8 +1055,8 @@ NXTsup:
                     R.ISupportCHK(iSup).Type = 1
                     CheckB = False
                     If DS.Supports(iSup).Type >= 4 Then GoTo NXTsup
-                    If DS.Staging(0).S(iSup).IsCalculated = False Then GoTo NXTsup
                     For iST = 0 To DS.GetNumberOfStages
+                        If DS.Staging(0).S(iST).IsCalculated = False Then GoTo NXTsup
                         If DS.Supports(iSup).IsActive(iST) = True Then
                             CheckB = True
                             Exit For
@@ -1092,7 +1092,7 @@ NXTsup:
 
                     If DS.Supports(iSup).Type = 0 OrElse (DS.Supports(iSup).Type = 2 And DS.Supports(iSup).IsPile) OrElse (DS.Supports(iSup).Type = 2 And DS.Supports(iSup).IsConnectedToHeelBlock) Then
                         For iST = 0 To DS.GetNumberOfStages
-                            If DS.Staging(0).S(iSup).IsCalculated = False Then GoTo NXTsup
+                            If DS.Staging(0).S(iST).IsCalculated = False Then GoTo NXTsup
                             If DS.Supports(iSup).IsActive(iST) = True Then
                                 CheckB = True
                                 Exit For
@@ -1124,7 +1124,7 @@ NXTsup:
                         GoTo NXTsup
                     End If
                     For iST = 0 To DS.GetNumberOfStages
-                        If DS.Staging(0).S(iSup).IsCalculated = False Then GoTo NXTsup
+                        If DS.Staging(0).S(iST).IsCalculated = False Then GoTo NXTsup
                         If DS.Supports(iSup).IsActive(iST) = True Then
                             CheckB = True
                             Exit For
@@ -1183,8 +1183,8 @@ NXTsup:
                 For iSup = 0 To DS.SoilNails.Count - 1
                     CheckB = False
                     For iST = 0 To DS.GetNumberOfStages
-                        If DS.Staging(0).S(iSup).IsCalculated = False Then GoTo NXTsup
-                        If DS.Staging(0).S(iSup).SlopeStabIsCalculated = False Then GoTo NXTsup
+                        If DS.Staging(0).S(iST).IsCalculated = False Then GoTo NXTsup
+                        If DS.Staging(0).S(iST).SlopeStabIsCalculated = False Then GoTo NXTsup
                         If DS.SoilNails(iSup).IsActive(iST) = True Then
                             CheckB = True
                             Exit For
@@ -1212,8 +1212,8 @@ NXTsup:
                 Dim CheckB As Boolean = False
                 For iSup = 0 To DS.SoilNails.Count - 1
                     CheckB = False
-                    If DS.Staging(0).S(iSup).IsCalculated = False Then GoTo NXTsup
                     For iST = 0 To DS.GetNumberOfStages
+                        If DS.Staging(0).S(iST).IsCalculated = False Then GoTo NXTsup
                         If DS.SoilNails(iSup).IsActive(iST) = True Then
                             CheckB = True
                             Exit For
@@ -1244,8 +1244,8 @@ NXTsup:
                     CheckB = False
 
                     For iST = 0 To DS.GetNumberOfStages
-                        If DS.Staging(0).S(iSup).IsCalculated = False Then GoTo NXTsup
-                        If DS.Staging(0).S(iSup).SlopeStabIsCalculated = False Then GoTo NXTsup
+                        If DS.Staging(0).S(iST).IsCalculated = False Then GoTo NXTsup
+                        If DS.Staging(0).S(iST).SlopeStabIsCalculated = False Then GoTo NXTsup
                         If DS.SoilNails(iSup).IsActive(iST) = True Then
                             CheckB = True
                             Exit For
@@ -1276,8 +1276,8 @@ NXTsup:
                     CheckB = False
 
                     For iST = 0 To DS.GetNumberOfStages
-                        If DS.Staging(0).S(iSup).IsCalculated = False Then GoTo NXTsup
-                        If DS.Staging(0).S(iSup).SlopeStabIsCalculated = False Then GoTo NXTsup
+                        If DS.Staging(0).S(iST).IsCalculated = False Then GoTo NXTsup
+                        If DS.Staging(0).S(iST).SlopeStabIsCalculated = False Then GoTo NXTsup
                         If DS.SoilNails(iSup).IsActive(iST) = True Then
                             CheckB = True
                             Exit For
@@ -2431,8 +2431,9 @@ NXTsup:
             ExamineColB(C) = True
             ColLimit(C) = 1.05#
             RedIfSmallerB(C) = True
-            ' Rows are matched to the stages of wall iW by position.
-            ColorDatagridViewCellsAllCellsALlStages(D, ExamineColB, DS.Staging(iW).S, ColLimit, RedIfSmallerB, True, DS)
+            ' Rows are matched to the stages of wall iW by position, or of wall 0 for the whole
+            ' section.
+            ColorDatagridViewCellsAllCellsALlStages(D, ExamineColB, DS.Staging(Math.Max(iW, 0)).S, ColLimit, RedIfSmallerB, True, DS)
 
         End Sub
         '****************************************************************************
@@ -3330,12 +3331,15 @@ PaintIT:
             MaxVal = 0
             MinVal = 0
             DSindexABS = -1
+            STindexABS = -1
             WindexABS = -1
             IndexABS = -1
             DSindexMAX = -1
+            STindexMAX = -1
             WindexMAX = -1
             IndexMAX = -1
             DSindexMIN = -1
+            STindexMIN = -1
             WindexMIN = -1
             IndexMIN = -1
         End Sub
