@@ -304,7 +304,7 @@ Public Module MOD_GraphContainer
                     Case "DateRangeType"
                         DateRangeType = CInt(w.InnerText)
                     Case "MyDate1"
-                        Dim myy As Integer = CInt(w.InnerText)
+                        Dim myy As Double = CDbl(w.InnerText)
                         MyDate1 = Date.FromOADate(myy)
                     Case "MyDate2"
                         Dim myy As Integer = CInt(w.InnerText)
@@ -385,7 +385,7 @@ Public Module MOD_GraphContainer
                         CurveColor = Drawing.Color.FromArgb(MyArgInt)
                     Case "ShowMarker"
                         ShowMarker = w.InnerText
-                    Case "MyWidth"
+                    Case "Width"
                         width = CInt(w.InnerText)
 
                     Case "xValues"
@@ -431,6 +431,7 @@ Public Module MOD_GraphContainer
                     g.Symbol = ZedGraph.SymbolType.UserDefined
             End Select
             g.ShowMarker = ShowMarker
+            g.Width = width
 
 
             Return g
