@@ -66,7 +66,7 @@ Module MOD_HSsmall
             Dim Ni As Integer, nSoils As Integer, N As Integer, nN As Integer
             Dim AnExtraLine As String
             Dim SoilCode As New MOD_SoilCodes.General_SoilCode
-            Dim Esoil1() As Double, AlreadySET As Boolean
+            Dim Esoil1() As Double, AlreadySET As Boolean, AlreadyClough As Boolean
 
             nN = ST.Count - 1
             nSoils = MySoils.Count - 1
@@ -75,6 +75,7 @@ Module MOD_HSsmall
             For Ni = 0 To nN
                 If (ST(Ni).SETTL_Calculated = False) Then
                     DS.Return_TempUserCode(Ni, SoilCodeIndex1, SoilCode)
+                    AlreadyClough = ST(Ni).Clough_Factors
                     ST(Ni).Clough_Factors = True ' if St(Ni).SETTL.calculated = False then this need to be set to true and re-set to original value after service
                     ' The Clough spring flag is forced on only for this settlement run, and the
                     ' user's setting is restored right after it.
@@ -82,6 +83,7 @@ Module MOD_HSsmall
                     ST(Ni).SETTL_Spring_Clough = True ' if St(Ni).SETTL.calculated = False then this need to be set to true and re-set to original value after service
                     MOD_BasalFS.STORER_SETTLEMENTS(Ni, MyW, ST(Ni), DS.Supports, MyB, Windex, DS.ProjectInfo.UnitSystem, MySoils, SoilCode, DS, DS.UseCustomLineMode, AnExtraLine, vbTab, False, ST(Ni).MyXML, MyWi, -1, P3)
                     ST(Ni).SETTL_Spring_Clough = AlreadySET
+                    ST(Ni).Clough_Factors = AlreadyClough
                 End If
                 ' now get STage Esoils per SOilLayer
                 SetStageEsoils(ST(Ni), P3.GeneralInfo, Esoil1, MySoils)
@@ -108,7 +110,7 @@ Module MOD_HSsmall
             x = x2 * (MyI.ConvDX) / Math.Max(x3, 1.8 * localMaxX)
             ' Applied after the division, so a zero or non-finite result from a zero denominator
             ' is discarded. Gamma 0 marks every soil -1.
-            If localMaxX = 0.0 Then x = 0.0
+            If Math.Max(x3, 1.8 * localMaxX) <= 0.0 Then x = 0.0
             SetSoilE(Esoils, MySoils, x)
         End Sub
         Sub SetSoilE(ByRef Esoil() As Double, ByRef MySoils As List(Of Soil), ByRef gamma As Double)
