@@ -65,10 +65,10 @@ Partial Module MOD_Helical
             Dim scl As Double = MyG.ScaleX, sclY As Double = MyG.ScaleY
 
             ' L and W are the pixel half-extents of the plate segment, projected with the anchor
-            ' angle. At angle 0, L = 0.5·sclY·Pitch·ConvDX and W = 0.5·scl·D·ConvDX, so a
+            ' angle. At angle 0, L = 0.5·scl·Pitch·ConvDX and W = 0.5·sclY·D·ConvDX, so a
             ' horizontal anchor draws the plate as a vertical segment of height D.
-            L = 0.5 * sclY * Pitch * MyI.ConvDX * Cos(H.Angle * Math.PI / 180) + 0.5 * scl * D * MyI.ConvDX * Sin(H.Angle * Math.PI / 180)
-            W = 0.5 * sclY * Pitch * MyI.ConvDX * Sin(H.Angle * Math.PI / 180) + 0.5 * scl * D * MyI.ConvDX * Cos(H.Angle * Math.PI / 180)
+            L = 0.5 * scl * Pitch * MyI.ConvDX * Cos(H.Angle * Math.PI / 180) + 0.5 * scl * D * MyI.ConvDX * Sin(H.Angle * Math.PI / 180)
+            W = 0.5 * sclY * Pitch * MyI.ConvDX * Sin(H.Angle * Math.PI / 180) + 0.5 * sclY * D * MyI.ConvDX * Cos(H.Angle * Math.PI / 180)
             ss = Max(2, scl * T * MyI.ConvDX)
             ' Screen y grows downward, so elevation is flipped through MyI.Top - Z.
             xp = Xo + (X - MyI.Left) * scl
@@ -139,10 +139,10 @@ Partial Module MOD_Helical
 
                         ' The text is moved R + 5 px below the plate so it clears the arrows.
                         If OptPlaceTextAtBottom Then
-                            xp = xp - g.MeasureString(DD, MyFontLarge, 200).Width / 2
-                            yp = yp + 5 + R
                             DD = "qTip= " & Math.Round(Q, 2) & Project3D.GeneralInfo.UnitS & _
                                     ", Ftip= " & Math.Round(CAPGEO(MyN), Project3D.GeneralInfo.RoundF) & Project3D.GeneralInfo.UnitF
+                            xp = xp - g.MeasureString(DD, MyFont, 200).Width / 2
+                            yp = yp + 5 + R
                             g.DrawString(DD, MyFont, Brushes.Black, xp, yp)
                         Else
                             g.DrawString(DD, MyFont, Brushes.Black, xp + L, yp + W)
@@ -210,8 +210,8 @@ L0:
 
             Dim scl As Double = MyG.ScaleX, sclY As Double = MyG.ScaleY
 
-            L = 0.5 * sclY * Pitch * MyI.ConvDX * Cos(H.Angle * Math.PI / 180) + 0.5 * scl * D * MyI.ConvDX * Sin(H.Angle * Math.PI / 180)
-            W = 0.5 * sclY * Pitch * MyI.ConvDX * Sin(H.Angle * Math.PI / 180) + 0.5 * scl * D * MyI.ConvDX * Cos(H.Angle * Math.PI / 180)
+            L = 0.5 * scl * Pitch * MyI.ConvDX * Cos(H.Angle * Math.PI / 180) + 0.5 * scl * D * MyI.ConvDX * Sin(H.Angle * Math.PI / 180)
+            W = 0.5 * sclY * Pitch * MyI.ConvDX * Sin(H.Angle * Math.PI / 180) + 0.5 * sclY * D * MyI.ConvDX * Cos(H.Angle * Math.PI / 180)
             ss = Max(2, scl * T * MyI.ConvDX)
             xp = Xo + (X - MyI.Left) * scl
             yp = Yo + (MyI.Top - Z) * sclY
@@ -240,6 +240,8 @@ L0:
         Public Sub Copy(ByRef H As HelicPlateResults)
             If H Is Nothing Then H = New HelicPlateResults
             H.X = X
+            H.Y = Y
+            H.H = Me.H
             H.Z = Z
             H.D = D
             H.T = T

@@ -338,8 +338,8 @@ Partial Module MOD_Helical
             ' Half the pitch and half the diameter are rotated by the pile angle. At 0 degrees the
             ' x offset is half the diameter and the y offset is half the pitch, so the line slants
             ' by one pitch.
-            Dim Deltavector_meter_x As Double = 0.5 * ScaleY * Me.Pitch * MyI.ConvDX * Math.Cos(angle) + 0.5 * ScaleX * Me.D * MyI.ConvDX * Math.Sin(angle)
-            Dim Deltavector_meter_y As Double = 0.5 * ScaleY * Me.Pitch * MyI.ConvDX * Math.Sin(angle) + 0.5 * ScaleX * Me.D * MyI.ConvDX * Math.Cos(angle)
+            Dim Deltavector_meter_x As Double = 0.5 * ScaleX * Me.Pitch * MyI.ConvDX * Math.Cos(angle) + 0.5 * ScaleX * Me.D * MyI.ConvDX * Math.Sin(angle)
+            Dim Deltavector_meter_y As Double = 0.5 * ScaleY * Me.Pitch * MyI.ConvDX * Math.Sin(angle) + 0.5 * ScaleY * Me.D * MyI.ConvDX * Math.Cos(angle)
             ' The width never drops below 2 pixels, so thin plates stay visible.
             Dim Thick As Double = Math.Max(2.0, ScaleX * Me.T * MyI.ConvDX)
 
@@ -393,8 +393,8 @@ Partial Module MOD_Helical
                     DD = Math.Max(Bext, B)
             End Select
 
-            Dim Deltavector_meter_x As Double = 0.5 * ScaleY * Me.Pitch * MyI.ConvDX * Math.Cos(angle) + 0.5 * ScaleX * DD * MyI.ConvDX * Math.Sin(angle)
-            Dim Deltavector_meter_y As Double = 0.5 * ScaleY * Me.Pitch * MyI.ConvDX * Math.Sin(angle) + 0.5 * ScaleX * DD * MyI.ConvDX * Math.Cos(angle)
+            Dim Deltavector_meter_x As Double = 0.5 * ScaleX * Me.Pitch * MyI.ConvDX * Math.Cos(angle) + 0.5 * ScaleX * DD * MyI.ConvDX * Math.Sin(angle)
+            Dim Deltavector_meter_y As Double = 0.5 * ScaleY * Me.Pitch * MyI.ConvDX * Math.Sin(angle) + 0.5 * ScaleY * DD * MyI.ConvDX * Math.Cos(angle)
             Dim Thick As Double = Math.Max(2.0, ScaleX * Me.T * MyI.ConvDX)
 
             Dim x1, y1, x2, y2, x3, y3 As Integer
