@@ -173,9 +173,9 @@ Partial Module MOD_Helical
                         hx1 = Math.Max(System.Math.Abs(hx1), 1)
                         hy1 = Math.Max(System.Math.Abs(hy1), 3)
 
-                        Z2 = (I - 1) * MyTB.MyPlates(index).S
-                        ' Here i1 and i2 carry over from the previous plate, so each step adds (I
-                        ' - 1) times this plate's spacing onto the position already reached.
+                        Z2 = If(I > 1, MyTB.MyPlates(index).S, 0.0)
+                        ' Here i1 and i2 carry over from the previous plate, so each step after
+                        ' the first adds this plate's spacing onto the position already reached.
                         i1 = CInt(i1 + Z2 * (System.Math.Cos(MySP.Angle * (Math.PI) / 180)) * XROT * ScaleX)
                         i2 = CInt(i2 + Z2 * (System.Math.Sin(MySP.Angle * (Math.PI) / 180)) * YROT * ScaleY)
                         CX1 = i1 - hx1
@@ -239,6 +239,8 @@ Partial Module MOD_Helical
                 End If
 
             End With
+            Pn1.Dispose()
+            shdSB.Dispose()
         End Sub
 
 
@@ -297,7 +299,7 @@ Partial Module MOD_Helical
                     QuT = Math.Round(QuT, U.rF)
                     Qshaft = Math.Round(Qshaft, U.rF)
                     kT *= (1 / U.L)
-                    TorqueRating = Math.Round(TorqueRating, U.rF)
+                    TorqueRating = Math.Round(TorqueRating, U.rM)
                 End If
 
                 ' The plates hold their own geometry and convert themselves with the same factors

@@ -387,7 +387,7 @@ Public Module MOD_HelicalPileAnalysisSettings
             ' Only TorqueRating, DeltaDepth, MaxDepth and Settlement_Ymax are rounded. The tieback
             ' limits and LimitSVE keep full precision.
             If (DoRound) Then
-                TorqueRating = Math.Round(TorqueRating, U.rF)
+                TorqueRating = Math.Round(TorqueRating, U.rM)
                 DeltaDepth = Math.Round(DeltaDepth, U.rL)
                 MaxDepth = Math.Round(MaxDepth, U.rL)
                 Settlement_Ymax = Math.Round(Settlement_Ymax, U.rDx)
