@@ -90,6 +90,7 @@ Partial Module MOD_Helical
                     Dim nSTS1 As Integer
                     ' This drops the single plate read above, so that exactly Nhelix plates are
                     ' read from the record.
+                    Dim plate0 As Helical_Plate = MyPlates(0)
                     MyPlates.Clear()
                     For a = 0 To Nhelix - 1
                         MyPlates.Add(New Helical_Plate)
@@ -102,7 +103,9 @@ Partial Module MOD_Helical
                             ' that plate and the anchor falls back to one shared plate definition.
                             nST = nSTS1
                             UseDifferentPlates = False
-                            Exit Try
+                            MyPlates.Clear()
+                            MyPlates.Add(plate0)
+                            Exit For
 
                         End Try
                     Next a
