@@ -121,7 +121,7 @@ Partial Module MOD_Helical
                     I = System.Math.Round(A1, Project3D.GeneralInfo.RoundIX)
                     A1 = Math.Sqrt(I / A)
                     r = System.Math.Round(A1, Project3D.GeneralInfo.RoundDX)
-                    A1 = Math.Pow(Dp, 3) / 6 - (Math.Pow((Dp - 2 * Tp), 3) / 6)
+                    A1 = (Math.Pow(Dp, 4) - Math.Pow((Dp - 2 * Tp), 4)) / (6 * Dp)
                     A1 = Math.Max(A1, 0)
                     Sxx = System.Math.Round(A1, Project3D.GeneralInfo.RoundIX)
                     ' Inner term equals (Dp-2Tp)^3/4, so this is outer minus inner plastic modulus
