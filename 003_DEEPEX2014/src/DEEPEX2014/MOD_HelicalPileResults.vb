@@ -766,7 +766,7 @@ Public Module MOD_HelicalPileResults
                     End If
                     If StressCheckGEOcomp(i) >= Me.RATmaxCompression Then
                         iCritComp = i
-                        RATmaxCompression = Me.StressCheckGEO(i)
+                        RATmaxCompression = Me.StressCheckGEOcomp(i)
                         RmaxComp = Me.PallGEO(i)
                         FmaxComp = Me.Fx(i)
 
@@ -1108,8 +1108,8 @@ Public Module MOD_HelicalPileResults
 
         End Function
         Public Function GetReportDZ(ByRef MyN As Integer) As Double
-            Dim myMinDz As Double = GetMinDz()
-            Dim myMaxDz As Double = GetMaxDz()
+            Dim myMinDz As Double = GetMinDz(MyN)
+            Dim myMaxDz As Double = GetMaxDz(MyN)
             If Math.Abs(myMinDz) < myMaxDz Then
                 Return myMaxDz
             Else
@@ -1144,7 +1144,7 @@ Public Module MOD_HelicalPileResults
             'find max moment, SHEAR, D
             Dim TEMP As Double
             For i = 0 To StressPoints.GetUpperBound(0)
-                TEMP = Math.Max(TEMP, GetMinDz(i))
+                TEMP = Math.Min(TEMP, GetMinDz(i))
             Next
             Return TEMP
 
@@ -1746,7 +1746,7 @@ myEND:
 
             ' The cap line uses the absolute Ty, so a negative value still plots on the positive
             ' side of the axis.
-            If OptShowCAP = True Then
+            If OptShowCAP = True AndAlso LNormal IsNot Nothing Then
 
                 Dim LNm(0 To 1), Tm(0 To 1) As Double
                 LNm(0) = SP.Z
@@ -1963,11 +1963,11 @@ myEND:
             CopyStressPoint(Me.StressPoints(MyN), h.StressPoints(MyN), -1)
 
 
-            Array_Copy(h.PYcriteria(MyN).Pall, Me.PYcriteria(MyN).Pall)
-            Array_Copy(h.PYcriteria(MyN).Pult, Me.PYcriteria(MyN).Pult)
-            Array_Copy(h.PYcriteria(MyN).HasPult, Me.PYcriteria(MyN).HasPult, -1)
-            Array_Copy(h.PYcriteria(MyN).yAll, Me.PYcriteria(MyN).yAll)
-            Array_Copy(h.PYcriteria(MyN).yUlt, Me.PYcriteria(MyN).yUlt)
+            Array_Copy(Me.PYcriteria(MyN).Pall, h.PYcriteria(MyN).Pall)
+            Array_Copy(Me.PYcriteria(MyN).Pult, h.PYcriteria(MyN).Pult)
+            Array_Copy(Me.PYcriteria(MyN).HasPult, h.PYcriteria(MyN).HasPult, -1)
+            Array_Copy(Me.PYcriteria(MyN).yAll, h.PYcriteria(MyN).yAll)
+            Array_Copy(Me.PYcriteria(MyN).yUlt, h.PYcriteria(MyN).yUlt)
 
         End Sub
         ''' <summary>
@@ -2027,6 +2027,7 @@ myEND:
             Array_Copy(S1.PER, S2.PER)
             'auditability
             Dim U As Integer = S1.MyXML.GetUpperBound(0)
+            Dim CopyStage As Integer = CopyStageXML
             If U >= 0 Then
                 ReDim Preserve S2.MyXML(0 To U)
                 If CopyStage < 0 Then
@@ -2148,7 +2149,7 @@ myEND:
             SetEnvelopeShears(iST1, iST2,
                                myVshear,
                               OptGenUltimate, DS)
-            For j = 0 To i
+            For j = 0 To Math.Min(i, myMneg.GetUpperBound(0))
                 myU = j + 2
                 mySTR(0, myU) = Math.Round(Me.StressPoints(iST1).Z(j), 3)
                 mySTR(1, myU) = Math.Round(myMneg(j), MyI.RoundM)
