@@ -246,14 +246,15 @@ Public Module MOD_HelicalTorqueInstallProfiles
 
         ''' <summary>
         ''' Points from iIns upward shift up one place and the new pair goes in at iIns. Inserting
-        ''' at 2 into 5 points gives 6, and the old point 2 moves to 3. A negative iIns changes
-        ''' nothing. Keeping DIAM ascending is up to the caller.
+        ''' at 2 into 5 points gives 6, and the old point 2 moves to 3. A negative iIns, or one
+        ''' above the point count, changes nothing. Keeping DIAM ascending is up to the caller.
         ''' </summary>
         Public Sub InsertPoint(ByRef iIns As Integer, ByRef VALinsP As Double, ByRef VALinsY As Double)
             Try
                 Dim i As Integer, mxD As Integer
-                mxD = Me.DIAM.GetUpperBound(0)
-                If iIns >= 0 Then
+                mxD = -1
+                If Me.DIAM Is Nothing = False Then mxD = Me.DIAM.GetUpperBound(0)
+                If iIns >= 0 And iIns <= mxD + 1 Then
                     mxD += 1
                     ReDim Preserve Me.DIAM(mxD)
                     ReDim Preserve Me.FACTOR(mxD)
