@@ -209,6 +209,8 @@ Partial Module MOD_HydraulicStruts
 
             End If
 
+            MyBr.Dispose()
+            MyPen.Dispose()
         End Sub
 
         ' change on 23/10/2025 v24.6.6.1 strut 1 no jack 
@@ -352,6 +354,8 @@ Partial Module MOD_HydraulicStruts
 
             End If
 
+            MyBr.Dispose()
+            MyPEN.Dispose()
         End Sub
         '--------------RENDERRING------------
         'changes on 24/06/2020 v1.9.7.84 draw connectors "X"
@@ -578,6 +582,8 @@ Partial Module MOD_HydraulicStruts
             'merges all,,,
             MyGRP.AddPath(MyGRP1, True)
             MyGRP.AddPath(MyGRP2, True)
+            MyGRP1.Dispose()
+            MyGRP2.Dispose()
 
         End Sub
 
