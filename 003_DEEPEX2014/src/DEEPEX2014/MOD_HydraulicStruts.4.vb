@@ -69,6 +69,7 @@ Partial Module MOD_HydraulicStruts
             Dim p1 As New Pen(Color.Black, 1)
             p1.DashStyle = DashStyle.Dash
             g.DrawPath(p1, MyGRP1)
+            p1.Dispose()
 
             'stiffeners (if required)
             If ST.StiffennersConnect Then
@@ -207,6 +208,7 @@ Partial Module MOD_HydraulicStruts
 
             g.FillPath(MyBR, MyGRP1)
             g.DrawPath(MyPEN, MyGRP1)
+            MyGRP1.Dispose()
 
         End Sub
 
@@ -283,12 +285,15 @@ Partial Module MOD_HydraulicStruts
             If JackType = 1 Then
                 Dim hb As New HatchBrush(HatchStyle.LightUpwardDiagonal, Color.LightGray, Color.Gray)
                 g.FillPath(hb, MyGRP1)
+                hb.Dispose()
             End If
 
             g.FillPath(MyBR, MyGRPP)
 
             g.DrawPath(MyPEN, MyGRP1)
             g.DrawPath(MyPEN, MyGRPP)
+            MyGRP1.Dispose()
+            MyGRPP.Dispose()
 
         End Sub
 
@@ -363,6 +368,7 @@ Partial Module MOD_HydraulicStruts
             Dim p1 As New Pen(MyPEN.Color)
             p1.DashStyle = System.Drawing.Drawing2D.DashStyle.Dash
             g.DrawPath(p1, MyGRP1)
+            p1.Dispose()
 
             'StrutPlates
             If StartStrutPlate.UsePlate Then
@@ -380,6 +386,7 @@ Partial Module MOD_HydraulicStruts
                 DrawStrutConnector(g, XX, ZZ, EndStrutPlate, MyG, Xo, Yo,
                     MyI, OptIsPlan, DIR, AngleRAD + Math.PI, MyGRP, MyPEN, MyBR, D, 0)
             End If
+            MyGRP1.Dispose()
 
         End Sub
 
@@ -437,6 +444,7 @@ Partial Module MOD_HydraulicStruts
             If PL.HasStiffeners And D > 0 Then
                 DrawStiffenerPlatesOnMember(g, X1, Z1, PL, MyG, AngleRAD, ConnectMemberSize, Xo, Yo, MyI, MyPEN, MyBR, MyGRP, ConnectMemberAng, DIR)
             End If
+            MyGRP1.Dispose()
 
         End Sub
 
@@ -571,7 +579,7 @@ Partial Module MOD_HydraulicStruts
             ' The base follows the member slope through tan(MemberSizeAng), and a zero angle gives
             ' a flat base. X offsets here carry no direction sign, so the side comes only from
             ' AngleRAD.
-            X(2) = X1 + PL.LstBot * MyI.ConvDX : Z(2) = Z1 + DIR_Z * (X(1) - X(0)) * Math.Tan(MemberSizeAng)
+            X(2) = X1 + PL.LstBot * MyI.ConvDX : Z(2) = Z1 + DIR_Z * (X(2) - X(0)) * Math.Tan(MemberSizeAng)
             X(3) = X1 : Z(3) = Z1
 
             If AngleRAD <> 0 Then
@@ -606,6 +614,7 @@ Partial Module MOD_HydraulicStruts
 
                 End If
             End If
+            MyGRP1.Dispose()
         End Sub
 
     End Class
