@@ -291,6 +291,7 @@ Partial Public Module MOD_HydraulicStruts
             HYD_Lmax *= U.L
             HYD_Lmin *= U.L
             HYD_Lout *= U.L
+            Lconnect *= U.L
 
             If DoRound Then
                 Lhydraulics = Math.Round(Lhydraulics, U.rL)
@@ -303,6 +304,7 @@ Partial Public Module MOD_HydraulicStruts
                 HYD_Lmax = Math.Round(HYD_Lmax, U.rL)
                 HYD_Lmin = Math.Round(HYD_Lmin, U.rL)
                 HYD_Lout = Math.Round(HYD_Lout, U.rL)
+                Lconnect = Math.Round(Lconnect, U.rL)
             End If
 
             ' An empty STDL is skipped, but the list itself must not be Nothing.
