@@ -179,7 +179,7 @@ Public Module MOD_HydraulicWales
 
                 If STDL.Count > 0 Then
                     For i As Integer = 0 To STDL.Count - 1
-                        STDL(i) = Math.Round(STDL(i), U.rM)
+                        STDL(i) = Math.Round(STDL(i), U.rL)
                     Next
                 End If
 
@@ -444,6 +444,7 @@ Public Module MOD_HydraulicWales
             H.TRANS = TRANS
             H.Ltrans = Ltrans
             H.JackType = JackType
+            H.JackDesignation = JackDesignation
             H.HYDinn = HYDinn
             H.HYDout = HYDout
             H.HYD_PmaxULT = HYD_PmaxULT
@@ -469,6 +470,10 @@ Public Module MOD_HydraulicWales
             CopyJointDim(StartJoint, H.StartJoint)
             CopyJointDim(EndJoint, H.EndJoint)
             H.EndJointTypeOptionAvailable = EndJointTypeOptionAvailable
+            H.JointMain_Type = JointMain_Type
+            H.SpecifyJointShearCap = SpecifyJointShearCap
+            H.VCAP_JOINT_ALL = VCAP_JOINT_ALL
+            H.VCAP_JOINT_ULT = VCAP_JOINT_ULT
 
         End Sub
         ''' <summary>
@@ -722,6 +727,8 @@ Public Module MOD_HydraulicWales
             Dim MYPEN2 As New Pen(MyPEN.Color)
             If BM.Type = STEELSECTIONTYPE_PLATE Or BM.Type = STEELSECTIONTYPE_RECTANGULARTUBE Then MYPEN2.DashStyle = Drawing2D.DashStyle.Dash
             g.DrawPath(MYPEN2, GRP)
+            MYPEN2.Dispose()
+            GRP.Dispose()
 
             '*****************Now draw the standpipe plates.
             Dim DRAWPLAN As Boolean = True
@@ -778,6 +785,7 @@ Public Module MOD_HydraulicWales
             g.FillPath(MyBR, GRP1)
             g.DrawPath(MyPEN, GRP1)
             MyGRP.AddPath(GRP1, True)
+            GRP1.Dispose()
 
         End Sub
         Public Function ReturnEI(ByRef MyI As ProjectInformation) As Double
