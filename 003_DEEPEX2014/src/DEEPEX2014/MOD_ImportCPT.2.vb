@@ -358,7 +358,7 @@ Partial Module MOD_ImportCPT
                             End If
 
                         Else
-                            If iMax > 0 Then LastDepth = Samples(iMax - 1).EndDepth
+                            LastDepth = Samples(iMax).EndDepth
                         End If
 
                     End If
