@@ -64,6 +64,8 @@ Partial Module MOD_ImportCPT
                         MyTYP(i) = 2
                     Case "U", "U2", "WATER"
                         MyTYP(i) = 3
+                    Case Else
+                        MyTYP(i) = -1
                 End Select
             Next
             'Units
@@ -279,22 +281,22 @@ Partial Module MOD_ImportCPT
 
             ' Each pass reprocesses every point with the current stresses and then recomputes
             ' them. The loop stops once VAL_IsWithinTolerance accepts the new bottom SVt against
-            ' the first estimate svo, which is never updated. It also stops after 30 passes.
+            ' the previous pass's value svo. It also stops after 30 passes.
             Dim MaxIterations As Integer = 30
             Do
                 i = i + 1
+                svo = Samples(Samples.GetUpperBound(0)).SVt
                 ProcessCPTpoints(MyI, gammaW)
                 CalcTotalVerticalStress(MyI, gW)
                 CalcEffectVerticalStress(MyI)
                 sv1 = Samples(Samples.GetUpperBound(0)).SVt
 
                 If i >= MaxIterations Then
-                    GoTo CalcMaxima
+                    Exit Do
                 End If
 
             Loop Until VAL_IsWithinTolerance(svo, sv1, d)
-            ' This line runs only when the loop ends within tolerance. After 30 passes the jump
-            ' skips it, and Test_Depth keeps its earlier value.
+            ' This line runs when the loop ends within tolerance and also after 30 passes.
             Test_Depth = Samples(Samples.GetUpperBound(0)).EndDepth
 
 CalcMaxima:
@@ -551,6 +553,7 @@ CalcMaxima:
             Next
 
 Error01:
+            If s IsNot Nothing Then s.Dispose()
 
         End Sub
         Private Sub DrawCPTpoint_SBTn(ByRef P As CPTlogPoint, ByRef g As Drawing.Graphics, ByRef MyG As GraphSetting, ByRef Xo As Integer, ByRef Yo As Integer, ByRef MyInfo As ProjectInformation, ByRef SCLy As Double, ByRef yMax As Double)
@@ -574,6 +577,8 @@ Error01:
             MyPath.AddLine(x1, y2, x0, y2)
             MyPath.CloseFigure()
             g.FillPath(f, MyPath)
+            f.Dispose()
+            MyPath.Dispose()
 
         End Sub
         Private Sub DrawCPTpoint_SBTnBase(ByRef P As CPTlogPoint, ByRef g As Drawing.Graphics, ByRef MyG As GraphSetting, ByRef Xo As Integer, ByRef Yo As Integer, ByRef SCLy As Double, ByRef yMax As Double)
@@ -596,6 +601,8 @@ Error01:
             MyPath.AddLine(x1, y2, x0, y2)
             MyPath.CloseFigure()
             g.FillPath(f, MyPath)
+            f.Dispose()
+            MyPath.Dispose()
 
         End Sub
         Public Sub Draw_qtgraph(ByRef g As Drawing.Graphics, ByRef MyInfo As ProjectInformation, ByRef SCLy As Double, ByRef Ymax As Double, _
