@@ -126,6 +126,7 @@ Partial Module MOD_ImportCPT
             For i = 0 To Me.Samples.GetUpperBound(0)
                 If Me.Samples(i).SBTn > 0 Then Exit For
             Next
+            xmin = i
             For i = 0 To Umax
 
                 ' Each point is plotted at the bottom of its interval. The value is an elevation
@@ -264,6 +265,7 @@ L0:
                     End If
                 End If
             Next
+            newFont.Dispose()
 
 L0:
         End Sub
@@ -459,12 +461,12 @@ L0:
                 If Me.Samples(i).SBTn > 0 Then Exit For
             Next
             xmin = i
-            ' Only entries from xmin on are filled. Earlier entries keep the default 0 in both
-            ' arrays.
-            For i = xmin To Umax
+            ' Only fs values from xmin on are filled. Earlier entries keep fs 0 but keep their
+            ' elevation.
+            For i = 0 To Umax
 
                 tempY(i) = Ymax - Me.Samples(i).EndDepth
-                tempX(i) = Samples(i).MyData.fs
+                If i >= xmin Then tempX(i) = Samples(i).MyData.fs
 
             Next
 
@@ -562,6 +564,7 @@ L0:
             For i = 0 To Me.Samples.GetUpperBound(0)
                 If Me.Samples(i).SBTn > 0 Then Exit For
             Next
+            xmin = i
 
             For i = 0 To Umax
 
