@@ -75,7 +75,7 @@ Partial Module MOD_ImportCPT
                     ElseIf sIN.StartsWith("GW During Test") Then
                         Dim WD As String
                         ' Only the 10 characters after the first colon are scanned.
-                        WD = (sIN.Substring(sIN.IndexOf(":") + 1, 10))
+                        WD = (sIN.Substring(sIN.IndexOf(":") + 1, Math.Min(10, sIN.Length - sIN.IndexOf(":") - 1)))
                         WD = WD.Replace(" ", "")
                         Dim MyWD As String
                         ' Characters that CInt rejects fall into the empty Catch, so only digits
@@ -258,6 +258,7 @@ Partial Module MOD_ImportCPT
                         ' restarts at the next row.
                         If Samples(sC).EndDepth = 0 Then
                             Samples = Nothing
+                            sC = -1
                         Else
                             ' A row shallower than 0.5 file units with a negative qc is dropped
                             ' again. If it was the only row, the array is cleared.
@@ -265,8 +266,10 @@ Partial Module MOD_ImportCPT
                                 If Samples(sC).MyData.qc < 0 Then
                                     If sC = 0 Then
                                         Samples = Nothing
+                                        sC = -1
                                     Else
                                         ReDim Preserve Samples(sC - 1)
+                                        sC = sC - 1
                                     End If
                                 End If
                             End If
@@ -276,7 +279,7 @@ Partial Module MOD_ImportCPT
             End While
             ' Units are converted only after the loop, so the depth tests above compare values in
             ' the file's own units.
-            HandleACSUnits(UkQc, UkD, UKU, MyI)
+            If Samples IsNot Nothing Then HandleACSUnits(UkQc, UkD, UKU, MyI)
             ' Runs only when more than one row was read. Negative qc is clamped to 0 before qt is
             ' summed, e.g. qc 3 and fs 0.05 give qt 3.05.
             If sC > 0 Then
