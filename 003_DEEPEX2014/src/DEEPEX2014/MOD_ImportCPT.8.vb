@@ -181,7 +181,7 @@ Partial Module MOD_ImportCPT
             MySL.gt = MeanGamma
             MySL.FR = MeanPhi
             MySL.FRcv = MySL.FR
-            MySL.FRpeak = MySL.FRpeak
+            MySL.FRpeak = MySL.FR
             MySL.c = 0
 
             MySL.Su = MeanSu
