@@ -138,12 +138,11 @@ Partial Public Module MOD_ImportCPT
                 Dim InputName As String
                 Try
                     ' The external library writes its XML to XMLfileToOpen. Any exception it
-                    ' raises is ignored, and ReadXMLcpt then loads whatever file exists at that
-                    ' path.
+                    ' raises is passed on, so nothing is imported and the function returns False.
                     ExportCPTLog(XMLfileToOpen, InputName, True)
                     '
                 Catch ex As Exception
-
+                    Throw
                 End Try
 
                 ' True clears the stored logs before the imported ones are added. False appends
