@@ -38,7 +38,7 @@ Module MOD_ImportDUX
             data = -1
             gg = 0
 
-            Dim myReader As System.IO.StreamReader = New System.IO.StreamReader(myFILE)
+            Using myReader As System.IO.StreamReader = New System.IO.StreamReader(myFILE)
             Dim lineR As String
             Dim sA, sB, de, dd As Double
 
@@ -71,8 +71,8 @@ Module MOD_ImportDUX
                     Dim q0 As String()
                     q0 = lineR.Split(",")
                     ' Only a field starting with "M" selects 1000; anything else selects 12. The
-                    ' line needs at least 15 comma fields, or indexing q0(14) throws.
-                    If q0(14).StartsWith("M") Then
+                    ' line needs at least 14 comma fields, or indexing q0(13) throws.
+                    If q0(13).Trim().StartsWith("M") Then
                         factorUnits = 1000
                     Else
                         factorUnits = 12
@@ -119,9 +119,9 @@ Module MOD_ImportDUX
 
                     If NewReading Or OptProcessDates Then
                         ' Survey,3,2014/8/8 11:39:22, 250,12424,12361,59
-                        Dim sDate As String = q1(1)
+                        Dim sDate As String = q1(2)
                         Dim dParsedDate As DateTime
-                        If (DateTime.TryParseExact(sDate, "yyyy/MM/dd HH:mm:ss", Nothing, System.Globalization.DateTimeStyles.None, dParsedDate)) Then
+                        If (DateTime.TryParseExact(sDate, "yyyy/M/d H:mm:ss", Nothing, System.Globalization.DateTimeStyles.None, dParsedDate)) Then
                             MyI.Readings(reading).MyDate = dParsedDate
                             ' The part after the space is the time, e.g. "10:20:11".
                             Dim sA1() As String = sDate.Split(" ")
@@ -215,9 +215,11 @@ Module MOD_ImportDUX
                     ' A0 & B0 are the REAL lateral difference values
 
                     ' SCREEN Data using BIAS attributes and Transposition correction objects
+                    realA0 = 0
+                    realB0 = 0
                     If MyI.Readings(reading).UseBiasShiftCorrection Then
-                        ' realA0 and realB0 are not reset per row or per survey, so once set they
-                        ' also apply to later rows and readings from this file.
+                        ' realA0 and realB0 are reset for every row, so they apply only to the
+                        ' reading that sets them.
                         If (Not MyI.Readings(reading).UseBiasDisplacements) Then
                             realA0 = MyI.Readings(reading).BIAS_Acor
                             realB0 = MyI.Readings(reading).BIAS_Bcor
@@ -246,7 +248,7 @@ SKIP:
 
             End While ' READ EOF
 
-            myReader.Close()
+            End Using
 
 
             ' Base format recalculates every reading and then all reading calculations; other
