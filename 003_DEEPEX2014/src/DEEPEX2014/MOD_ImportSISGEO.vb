@@ -360,7 +360,7 @@ Module MOD_ImportSISGEO
                 If MyI.ProbeConstant = 0 Then R.UseProbeConstant = True
 
                 If R.UseProbeConstant = True Then
-                    Ft = R.ProbeConstant / div     ' Probe Constant.  we need to divide by this number because the actual sensor numbers are raw digits not degree tilt.
+                    Ft = ProbeC / div     ' Probe Constant.  we need to divide by this number because the actual sensor numbers are raw digits not degree tilt.
                 End If
 
                 ' The direction signs scale both the check sums and the displacements.
