@@ -600,6 +600,7 @@ Module MOD_InclinoGraphController
                         gr.addCurve(GraphC)
                     End If
                 Next
+                gr.GraphControl.GraphPane.YAxis.Scale.IsReverse = False
                 gr.YAxisTitle = SiteMasterLangFile.lstr(3) & " B-B' (" & UnitDescribeString(MySite.UnitsDx) & ")"
                 gr.XAxisTitle = "x (" & UnitDescribeString(MySite.UnitsDepth) & ")"
             End If
@@ -927,12 +928,19 @@ Module MOD_InclinoGraphController
                 gr.YAxisTitle = SiteMasterLangFile.lstr(28) & " (deg)"
                 gr.XAxisTitle = "x (" & UnitDescribeString(MySite.UnitsDepth) & ")"
             End If
-            ' The X scale is pinned in every branch to 0 to 360, with majors of 90 (four per turn)
-            ' and minors of 15 (six per major). In the vertical branches X carries PolarROT.
-            gr.GraphControl.GraphPane.XAxis.Scale.Min = 0
-            gr.GraphControl.GraphPane.XAxis.Scale.Max = 360
-            gr.GraphControl.GraphPane.XAxis.Scale.MinorStep = 15
-            gr.GraphControl.GraphPane.XAxis.Scale.MajorStep = 90
+            ' The X scale is pinned in the vertical branches to 0 to 360, with majors of 90 (four per
+            ' turn) and minors of 15 (six per major). In the vertical branches X carries PolarROT.
+            If MyIN.IsHorizontalInclinometer = False Then
+                gr.GraphControl.GraphPane.XAxis.Scale.Min = 0
+                gr.GraphControl.GraphPane.XAxis.Scale.Max = 360
+                gr.GraphControl.GraphPane.XAxis.Scale.MinorStep = 15
+                gr.GraphControl.GraphPane.XAxis.Scale.MajorStep = 90
+            Else
+                gr.GraphControl.GraphPane.XAxis.Scale.MinAuto = True
+                gr.GraphControl.GraphPane.XAxis.Scale.MaxAuto = True
+                gr.GraphControl.GraphPane.XAxis.Scale.MinorStepAuto = True
+                gr.GraphControl.GraphPane.XAxis.Scale.MajorStepAuto = True
+            End If
             gr.showSelectorOnly(True)
             gr.cmbCurves.Visible = True
             gr.cmbCurves.Editable = False
@@ -1581,7 +1589,7 @@ Module MOD_InclinoGraphController
                 If MyIN.CheckSumsInDXunits Then
                     gr.YAxisTitle = gr.YAxisTitle & " (" & UnitDescribeString(MySite.UnitsDx) & ")"
                 End If
-                gr.GraphControl.GraphPane.YAxis.Scale.IsReverse = True
+                gr.GraphControl.GraphPane.YAxis.Scale.IsReverse = False
                 gr.XAxisTitle = "x (" & UnitDescribeString(MySite.UnitsDepth) & ")"
             End If
             gr.showSelectorOnly(True)
@@ -1945,6 +1953,7 @@ SkipThisGraph_:
             If MyIN.MyZones(ZoneIndex).MyPolar Is Nothing Then GoTo SkipThisGraph_
             ' Past this point X must be non-empty, because top and the label use its last element.
             If MyIN.MyZones(ZoneIndex).MyPolar.X Is Nothing Then GoTo SkipThisGraph_
+            If MyIN.MyZones(ZoneIndex).MyPolar.X.Length = 0 Then GoTo SkipThisGraph_
             GraphC = Nothing
             GraphC = Nothing
             GraphC = New GraphCurve(MyIN.Name, MyIN.MyColor,
@@ -2406,6 +2415,7 @@ SkipThisGraph_:
                             rf.Width = bmp1.Width
                             rf.Height = bmp1.Height
                             gc.MyDetectPath.GRP.AddRectangle(rf)
+                            bmp1.Dispose()
                         End If
                     Catch ex As Exception
 

@@ -352,6 +352,7 @@ Module MOD_SensorConnectorDS_Drawing
                         ' The hit rectangle takes the bitmap's size, so clicks match the drawn
                         ' panel.
                         GC.MyDetectPath.GRP.AddRectangle(Upperleft)
+                        Myimage.Dispose()
                     End If
                 Catch ex As Exception
 
@@ -483,6 +484,7 @@ Module MOD_SensorConnectorDS_Drawing
                         Upperleft.Width = Myimage.Width
                         Upperleft.Height = Myimage.Height
                         GC.MyDetectPath.GRP.AddRectangle(Upperleft)
+                        Myimage.Dispose()
                     End If
                 Catch ex As Exception
 
