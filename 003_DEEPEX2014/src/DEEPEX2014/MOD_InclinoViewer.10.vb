@@ -37,8 +37,9 @@ Partial Module MOD_InclinoViewer
 
             ' The base reading is also processed against itself, so every reading goes through the
             ' same corrections.
+            ProcessReadingCalculations(idxBase, R, R(idxBase), MyI, OptAskAgainB)
             For k As Integer = 0 To R.GetUpperBound(0)
-                If R(k) IsNot Nothing Then
+                If R(k) IsNot Nothing AndAlso k <> idxBase Then
                     ProcessReadingCalculations(k, R, R(idxBase), MyI, OptAskAgainB)
                 End If
             Next
@@ -48,7 +49,7 @@ Partial Module MOD_InclinoViewer
                 ResizeReadingData(R)
             End If
             For k As Integer = 0 To R.GetUpperBound(0)
-                If R(k).isIncluded Then nValidReadings += 1
+                If R(k) IsNot Nothing AndAlso R(k).isIncluded Then nValidReadings += 1
             Next
             ' Thinning starts only once the included count reaches Type_Db_Max.
             If nValidReadings >= Type_Db_Max Then
@@ -60,20 +61,21 @@ Partial Module MOD_InclinoViewer
                     If MyAns <> MsgBoxResult.Yes Then Exit Sub
                 End If
                 For k As Integer = 0 To R.GetUpperBound(0)
-                    R(k).isIncluded = False
+                    If R(k) IsNot Nothing Then R(k).isIncluded = False
                 Next
                 ' Keeps about one reading in ten, walking back from the latest so the newest
                 ' reading is always marked. With an upper bound of 100 the step is 10, so indices
                 ' 100, 90, ..., 0 are kept. With an upper bound below 15 the step rounds to 1.
                 ' Disregarded readings stay excluded.
                 For k As Integer = R.GetUpperBound(0) To 0 Step -Math.Max(R.GetUpperBound(0) / 10, 1)
+                    If R(k) Is Nothing Then Continue For
                     R(k).isIncluded = True
                     If R(k).disregardReading Then R(k).isIncluded = False
                 Next
                 ' Cleared through ByRef so later calls thin the list without asking again.
                 OptAskMultReadingsB = False
                 ' The second-to-last reading is included even when it is flagged as disregarded.
-                R(R.GetUpperBound(0) - 1).isIncluded = True
+                If R(R.GetUpperBound(0) - 1) IsNot Nothing Then R(R.GetUpperBound(0) - 1).isIncluded = True
             End If
         End Sub
         Public Sub ProcessReadingCalculations(ByRef iRead As Integer, ByRef R() As Reading, ByRef RB As Reading, _
@@ -98,7 +100,7 @@ Partial Module MOD_InclinoViewer
                 If Me.UseDifferentElevations = False Then
                     n1 = ReturnLastPreviousValidReadingIndex(iRead)
                     n1 = Math.Max(n1, 0)
-                    ResizeReadingFromBaseReading(R(n1), RB)
+                    ResizeReadingFromBaseReading(RB, R(iRead))
                     n2 = R(iRead).Z.GetUpperBound(0) + 1
                     R(iRead).Npoints = n2
                 Else
@@ -277,7 +279,7 @@ InvalidReading:
             Dim n1 As Integer
             If R Is Nothing Then Exit Sub
             For k As Integer = 0 To R.GetUpperBound(0)
-                If R(k).Z IsNot Nothing Then
+                If R(k) IsNot Nothing AndAlso R(k).Z IsNot Nothing Then
                     ' Drops the last point. Readings with a single point are left as they are, and
                     ' a reading that fails is skipped.
                     n1 = R(k).Z.GetUpperBound(0) - 1
@@ -347,17 +349,20 @@ InvalidReading:
                     '-READ THROUGH THE SOURCE FILE
                     '-APPEND EACH LINE TO THE TARGET FILE
                     FileOpen(105, MySource, OpenMode.Input, OpenAccess.Read)
-                    FileOpen(106, MyTargGKN, OpenMode.Output)
-                    Dim MyLine As String
+                    Try
+                        FileOpen(106, MyTargGKN, OpenMode.Output)
+                        Dim MyLine As String
 
-                    Do While EOF(105) = False
-                        MyLine = LineInput(105)
-                        If MyLine <> "" Then
-                            PrintLine(106, MyLine)
-                        End If
-                    Loop
-                    FileClose(105)
-                    FileClose(106)
+                        Do While EOF(105) = False
+                            MyLine = LineInput(105)
+                            If MyLine <> "" Then
+                                PrintLine(106, MyLine)
+                            End If
+                        Loop
+                    Finally
+                        FileClose(105)
+                        FileClose(106)
+                    End Try
                 End If
             End If
         End Function
