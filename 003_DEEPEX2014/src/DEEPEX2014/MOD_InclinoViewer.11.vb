@@ -46,8 +46,8 @@ Partial Module MOD_InclinoViewer
                 kMax = R.Xpos.GetUpperBound(0)
                 Alf = MinAlpha
                 ' Transparency depends on the point index, so the trace fades along its length.
-                ' Example: kMax = 9 gives bSize = 15, so point 9 gets alpha 220 and point 0 gets
-                ' 85.
+                ' Example: kMax = 9 gives bSize = 15, so point 9 gets alpha 235 and point 0 gets
+                ' 100.
                 bSize = (250 - MinAlpha) / (kMax + 1)
                 MyPen.Color = Color.FromArgb(Alf, MyColor.R, MyColor.G, MyColor.B)
                 XPointref.Lat = Me.LAT
@@ -60,8 +60,8 @@ Partial Module MOD_InclinoViewer
                 For i = kMax To 0 Step -1
                     '0 1 2 ...........kMax
                     'kMax kMax-1....... 0
-                    'Transparency=  MinAlpha +(i-1)*bSize
-                    Alf = MinAlpha + (i - 1) * bSize
+                    'Transparency=  MinAlpha +i*bSize
+                    Alf = MinAlpha + i * bSize
                     MyPen.Color = Color.FromArgb(Alf, MyColor.R, MyColor.G, MyColor.B)
 
                     ' Rotates the point by AxAngle and scales it to pixels. o subtracts because
@@ -81,6 +81,7 @@ Partial Module MOD_InclinoViewer
                     path.AddArc(l - rad, m - rad, d, d, 0, 360)
                     g.FillPath(Brushes.Yellow, path)
                     g.DrawArc(MyPen, l - rad, m - rad, d, d, 0, 360)
+                    path.Dispose()
 
                 Next i
                 Dim MyFont As New Font("Arial", 10, FontStyle.Bold)
@@ -103,6 +104,7 @@ Partial Module MOD_InclinoViewer
                         path.AddArc(l - rad, m - rad, d, d, 0, 360)
                         g.FillPath(Brushes.Yellow, path)
                         g.DrawArc(MyPen, l - rad, m - rad, d, d, 0, 360)
+                        path.Dispose()
                         ' The label shows the resultant of X and Y rounded to a whole number, and
                         ' the depth to 2 decimals.
                         Dim Lbl As String = GREEK_DELTA & "=" & Math.Round(Math.Sqrt(ZN.MyPolar.X(i) ^ 2 + ZN.MyPolar.Y(i) ^ 2)) & " " & UnitDescribeString(MySite.UnitsDx) & ", @" & Math.Round(ZN.MyPolar.Depth(i), 2) & " " & UnitDescribeString(MySite.UnitsDepth)
@@ -110,6 +112,9 @@ Partial Module MOD_InclinoViewer
 
                     End If
                 End If
+                MyFont.Dispose()
+                MyBrush.Dispose()
+                MyPen.Dispose()
 
             Catch ex As Exception
             End Try
@@ -157,6 +162,7 @@ Partial Module MOD_InclinoViewer
                 Dim dia As Integer = 2 * rad
                 Dim pen As Pen = New Pen(W1.MyColor)
                 g.DrawArc(pen, k - rad, l - rad, dia, dia, 0, 360)
+                pen.Dispose()
                 txt = W1.MaxDX
                 g.DrawString(txt, MyFontSmall, Brushes.White, k + rad + 3, l - 5)
             Next
@@ -382,7 +388,7 @@ Partial Module MOD_InclinoViewer
         Public Function FindReadingWithMinSameTopEL(ByRef iRead As Integer, ByRef R() As Reading) As Integer
             'based on current point , find the path to this reading begining at the reading point
             FindReadingWithMinSameTopEL = -1
-            Dim EL0 As Integer
+            Dim EL0 As Double
             EL0 = R(iRead).EL(0)
             Dim XXX As Boolean
             For i = iRead - 1 To 0 Step -1
@@ -695,6 +701,14 @@ Partial Module MOD_InclinoViewer
                     End If
                 Next ipoint1
             Next ipoint
+            If Me.UseCustomBaseReading = True Then
+                For ipoint = 0 To im
+                    If LindA(ipoint) = Me.BaseReadingIndex Then
+                        Me.BaseReadingIndex = ipoint
+                        Exit For
+                    End If
+                Next ipoint
+            End If
 
 
         End Sub
