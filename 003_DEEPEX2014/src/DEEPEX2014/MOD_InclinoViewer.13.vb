@@ -516,6 +516,8 @@ L0:
 
 
 L0:
+                If MyFont IsNot Nothing Then MyFont.Dispose()
+                If Mybrush IsNot Nothing Then Mybrush.Dispose()
 
 
             End Sub
