@@ -380,7 +380,7 @@ Partial Module MOD_InclinoViewer
             RotB_Max = 0 : RotB_Min = 0 : RotB_ABS = 0
             Da_Max = 0 : Da_Min = 0 : Da_ABS = 0
             Db_Max = 0 : Db_Min = 0 : Db_ABS = 0
-            Xpos = 0 : Ypos = 0
+            Xpos = 0 : Ypos = 0 : Depth = 0
 
             PolarMax = 0 : PolarTheta = 0
             ' PolarMax starts at 0 and only a strictly larger PolarDX replaces it. When no point
@@ -541,6 +541,17 @@ Partial Module MOD_InclinoViewer
                 For I = 0 To UB
                     W2.MyGraphs(I) = New MOD_InclinoViewer.TimeGraph(0)
                     MyGraphs(I).CopyTo(W2.MyGraphs(I))
+                Next
+            End If
+
+            If MyRateGraphs Is Nothing Then
+                W2.MyRateGraphs = Nothing
+            Else
+                UB = MyRateGraphs.GetUpperBound(0)
+                ReDim W2.MyRateGraphs(UB)
+                For I = 0 To UB
+                    W2.MyRateGraphs(I) = New MOD_InclinoViewer.TimeGraph(0)
+                    MyRateGraphs(I).CopyTo(W2.MyRateGraphs(I))
                 Next
             End If
 
