@@ -23,7 +23,7 @@ Partial Module MOD_InclinoViewer
             Dim i As Integer
             For i = 0 To X.GetUpperBound(0)
                 Xdraw(i) = X(i) * Cos(AxAngle) - Y(i) * Sin(AxAngle)
-                Ydraw(i) = -X(i) * Sin(AxAngle) + Y(i) * Cos(AxAngle)
+                Ydraw(i) = X(i) * Sin(AxAngle) + Y(i) * Cos(AxAngle)
             Next
         End Sub
     End Class
