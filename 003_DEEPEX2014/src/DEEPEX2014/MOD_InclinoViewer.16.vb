@@ -188,13 +188,14 @@ Partial Module MOD_InclinoViewer
             Dim s As String
             Dim MyDIR As String = MyPrefs.BasePath + "_UserProbeConfigurations\"
             ' Every file in the folder is deleted before writing, even when P is Nothing, so
-            ' afterwards the folder holds only the probes passed in. Errors are swallowed, so a
-            ' missing folder means nothing is saved.
+            ' afterwards the folder holds only the probes passed in. Errors while deleting are
+            ' swallowed; errors while writing a probe file reach the caller.
             Dim MyFiles() As String = IO.Directory.GetFiles(MyDIR)
             For Each s In MyFiles
                 My.Computer.FileSystem.DeleteFile(s)
             Next
             If P Is Nothing Then Exit Sub
+            On Error GoTo 0
             For i As Integer = 0 To P.GetUpperBound(0)
                 ' The file name comes from ProbeName, so when two probes share a name only the
                 ' last one is kept.
