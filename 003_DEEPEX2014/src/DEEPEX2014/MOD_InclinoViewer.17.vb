@@ -174,6 +174,7 @@ L0:
             Dim TimeString As String
 
             S = New IO.StreamReader(F)
+            Try
             If R Is Nothing Then iMax = -1 Else iMax = R.GetUpperBound(0)
 
             Do Until S.EndOfStream
@@ -192,18 +193,18 @@ L0:
 
                     ' Date read =            05/05/2015
                     ss = S.ReadLine.Split(":")
-                    Dim S1 = ss(1).TrimEnd(" ")
+                    Dim S1 = ss(1).Trim(" ")
 
                     ' Time read =           10:18:36
                     ss = S.ReadLine.Split(":")
                     ' Splitting on the colon also cuts the time itself, so its hours, minutes and
                     ' seconds come back as fields 1 to 3.
-                    Dim S2 = ss(1) & ":" & ss(2) & ":" & ss(3)
+                    Dim S2 = (ss(1) & ":" & ss(2) & ":" & ss(3)).Trim(" ")
 
                     s0 = S1 & " " & S2
 
                     Dim dd1 As Date
-                    If DateTime.TryParseExact(s0, "MM/dd/yy HH:mm:ss", Nothing, Globalization.DateTimeStyles.None, dd1) Then
+                    If DateTime.TryParseExact(s0, New String() {"MM/dd/yyyy HH:mm:ss", "MM/dd/yy HH:mm:ss"}, Nothing, Globalization.DateTimeStyles.None, dd1) Then
                         R(iMax).MyDate = dd1
                         ' The hole name and date are put together only when the date parses;
                         ' otherwise Name keeps the bare project value.
@@ -244,6 +245,9 @@ L0:
                     s0 = S.ReadLine
                 End If
             Loop
+            Finally
+                S.Close()
+            End Try
         End Sub
 
         Public Sub ImportFromRSTFile(ByRef F As String, ByRef R As SpiralCorrection)
@@ -256,6 +260,7 @@ L0:
             Dim TimeString As String
 
             S = New IO.StreamReader(F)
+            Try
             s0 = S.ReadLine
 
             ss = S.ReadLine.Split(",") 'name
@@ -264,10 +269,10 @@ L0:
             ss = S.ReadLine.Split(",")
             ss = S.ReadLine.Split(",")  'probe
 
+            If R Is Nothing Then R = New SpiralCorrection
             If (ss(1) <> "") Then
                 R.Probe = ss(1)
             End If
-            If R Is Nothing Then R = New SpiralCorrection
 
             ss = S.ReadLine.Split(",")
             ss = S.ReadLine.Split(",") ' date and time
@@ -348,13 +353,20 @@ L1:
             ' cerco il punto di quota maggiore (il toe) che dovrebbe essere ruotato di zero
             ' e alzo tutto quanto in modo che questo punto abbia correzione zero
             Dim X As Double
-            ' The reference is A(0), the first row stored, whatever its depth. For example, A =
+            ' The reference is the A of the deepest row stored. For example, A =
             ' 12.4 and 13.1 become 0 and 0.7. B then mirrors A.
-            X = R.A(0)
+            Dim iToe As Integer = 0
+            For i2 = 1 To R.Z.GetUpperBound(0)
+                If R.Z(i2) > R.Z(iToe) Then iToe = i2
+            Next
+            X = R.A(iToe)
             For i2 = 0 To R.A.GetUpperBound(0)
                 R.A(i2) = Math.Round(R.A(i2) - X, 3)
                 R.B(i2) = R.A(i2)
             Next
+            Finally
+                S.Close()
+            End Try
 
         End Sub
 
@@ -367,6 +379,7 @@ L1:
 
 
             SS = New IO.StreamReader(F)
+            Try
             ' name e probe non sono fondamentali
             n = SS.ReadLine()
             ' R must already exist; it is not created here.
@@ -384,6 +397,9 @@ L1:
                 R.B(i) = R.A(i)
             Next
             R.MyDate = Today()
+            Finally
+                SS.Close()
+            End Try
         End Sub
 
         Public Sub ImportFromSISGEOFileTXT(ByRef F As String, ByRef R As SpiralCorrection)
@@ -396,6 +412,7 @@ L1:
 
 
             SS = New IO.StreamReader(F)
+            Try
             ' name e probe non sono fondamentali
             R.Name = SS.ReadLine() ' name
             n = SS.ReadLine()
@@ -419,6 +436,9 @@ L1:
                 R.B(i) = R.A(i)
             Next
             R.MyDate = Today()
+            Finally
+                SS.Close()
+            End Try
         End Sub
 
         Public Sub WriteAllXMLs(ByRef S() As SpiralCorrection, ByRef DIR As String)
@@ -427,8 +447,10 @@ L1:
             Dim i As Integer
             Dim n As Integer
             Dim F As String
+            For Each f0 As String In IO.Directory.GetFiles(DIR, "SpiralCorrection*.xml")
+                IO.File.Delete(f0)
+            Next
             If S Is Nothing Then
-                My.Computer.FileSystem.DeleteFile("*.XML")
                 Exit Sub
             End If
             n = S.GetUpperBound(0)
