@@ -359,12 +359,13 @@ L0:
 
         Public Sub WriteAllXMLs(ByRef S() As TransposeCorrection, ByRef DIR As String)
             On Error Resume Next
-            If S Is Nothing Then
-                My.Computer.FileSystem.DeleteFile("*.XML")
-            Else
+            For Each f As String In My.Computer.FileSystem.GetFiles(DIR, FileIO.SearchOption.SearchTopLevelOnly, "TransposeCorrection*.xml")
+                My.Computer.FileSystem.DeleteFile(f)
+            Next
+            If S IsNot Nothing Then
                 Dim fileName As String
                 ' Only indices 0 to the upper bound are written. Files left from a longer list
-                ' stay in DIR, and ReadAllXmlFiles loads them too.
+                ' were deleted above, so ReadAllXmlFiles does not load them.
                 For i = 0 To S.GetUpperBound(0)
                     ' DIR is joined without a separator, so it must end with one. Item 2 is
                     ' written as "TransposeCorrection2.xml".
@@ -668,13 +669,14 @@ L0:
 
         Public Sub WriteAllXMLs(ByRef S As List(Of DepthCorrection), ByRef DIR As String)
             On Error Resume Next
-            If S Is Nothing Then
-                My.Computer.FileSystem.DeleteFile("*.XML")
-            Else
+            For Each f As String In My.Computer.FileSystem.GetFiles(DIR, FileIO.SearchOption.SearchTopLevelOnly, "DepthCorrection*.xml")
+                My.Computer.FileSystem.DeleteFile(f)
+            Next
+            If S IsNot Nothing Then
                 Dim fName As String
                 For i = 0 To S.Count - 1
                     ' DIR must end with a separator, and item 0 is written as
-                    ' "DepthCorrection0.xml". Files left from a longer list stay in DIR.
+                    ' "DepthCorrection0.xml". Files left from a longer list were deleted above.
                     fName = DIR & "DepthCorrection" & CStr(i) & ".xml"
                     S(i).SaveToXML(fName, CStr(i))
                 Next i
