@@ -310,7 +310,7 @@ Partial Public Class SiteImage
     Public Sub ReturnActualCoordFromPixels(ByRef Xpt As Integer, ByRef Ypt As Integer, ByRef Xpoint As Double, ByRef Ypoint As Double, ByRef SCL As Double)
         ' Pixel Y grows downward, hence Yp - Ypt. XaxisAngle is in radians, and SCL must not be
         ' zero.
-        Xpoint = ((Xpt - Me.Xp) / SCL + Me.Xref) * Math.Cos(Me.XaxisAngle) + ((Me.Yp - Ypt) / SCL + Me.Yref) * Math.Sin(Me.XaxisAngle)
+        Xpoint = ((Xpt - Me.Xp) / SCL + Me.Xref) * Math.Cos(Me.XaxisAngle) - ((Me.Yp - Ypt) / SCL + Me.Yref) * Math.Sin(Me.XaxisAngle)
         Ypoint = ((Xpt - Me.Xp) / SCL + Me.Xref) * Math.Sin(Me.XaxisAngle) + ((Me.Yp - Ypt) / SCL + Me.Yref) * Math.Cos(Me.XaxisAngle)
     End Sub
     Public Sub DrawMyPlanImage(ByRef g As System.Drawing.Graphics, ByRef MyS As Saite, ByRef MyScale As Double, ByRef OptBlack As Boolean, ByRef Xo As Integer, ByRef Yo As Integer, ByRef OptDrawImg As Boolean, OptShowTilts As Boolean, ByRef OptShowSensors As Boolean, ByRef OptShowAlerts As Boolean, ByRef ViewFltrs As SensorFilterOptions, ByRef MyPrefs As Prefs)
@@ -324,12 +324,13 @@ Partial Public Class SiteImage
                 ' Serve il fattore di scala per le misure lineari
                 mysc = MyScale
                 If OptDrawImg Then
-                    Dim MyImg As Image = Bitmap.FromFile(FullFIl)
+                    Using MyImg As Image = Bitmap.FromFile(FullFIl)
                     Dim h As Integer = MyImg.Height
                     Dim w As Integer = MyImg.Width
                     ' The plan is cleared to white and the image is drawn at its own pixel size.
                     g.Clear(Color.White)
                     g.DrawImage(MyImg, Xo, Yo, w, h)
+                    End Using
                 End If
             End If
 
@@ -365,7 +366,7 @@ Partial Public Class SiteImage
                 Try
 
                     If If(ViewFltrs Is Nothing, True, ViewFltrs.Opts.ShowTopoPoints) Then
-                        If Not MySite.TopoMonitoringGroups Is Nothing Then
+                        If Not MyS.TopoMonitoringGroups Is Nothing Then
                             MOD_TopoMonitoringDrawing.TopoMonitoringDrawing.DrawTopoMonitoringPlanWithoutGeneratePaths(g, myScd, Xo, Yo, MyS.GeneralInfo, MyS.TopoMonitoringGroups, ViewFltrs.Opts)
                         End If
 
@@ -394,7 +395,7 @@ Partial Public Class SiteImage
                     If Not MyS.Sensors Is Nothing Then
                         ' Alerts are drawn before the sensors, so sensor markers end up on top.
                         If OptShowAlerts Then
-                            SensorCollection.DrawAlertsSensorList(g, MySite.Sensors, -1, mysc, Me.XaxisAngle, Me.MarkerSize, myScd, MySite.GeneralInfo, False, Date.Now, Xo, Yo)
+                            SensorCollection.DrawAlertsSensorList(g, MyS.Sensors, -1, mysc, Me.XaxisAngle, Me.MarkerSize, myScd, MyS.GeneralInfo, False, Date.Now, Xo, Yo)
                         End If
 
                         For Each mysens In MyS.Sensors
@@ -409,7 +410,7 @@ Partial Public Class SiteImage
                             Dim marker_sizeMM As Double = 200.0#
                             ' A fixed time limit is used here, not a date the user picks.
                             Dim timeLimit As Date = Date.FromOADate(80000.0#)
-                            For Each mysens In MySite.Sensors
+                            For Each mysens In MyS.Sensors
                                 ' Tilts
 
                                 If Not (mysens.LNG = 0.0#) And Not (mysens.LAT = 0.0#) Then
@@ -451,12 +452,15 @@ Partial Public Class SiteImage
             ' Serve il fattore di scala per le misure lineari
             mysc = MyScale
             If OptDrawImg Then
-                Dim MyImg As Image = Bitmap.FromFile(FullFIl)
+                Using MyImg As Image = Bitmap.FromFile(FullFIl)
                 ' The background is not cleared first, so earlier drawing stays under the image.
                 g.DrawImage(MyImg, Xo, Yo)
+                End Using
             End If
         End If
 
+
+        If Me.Scale = 0 Then Exit Sub
 
         Dim Xp As Integer
         Dim Yp As Integer
