@@ -14,7 +14,7 @@ Partial Module MOD_InclinoViewer
 
     Public Sub Draw_NewSinglePointGraphInst(ByRef g As Graphics, ByRef VAL() As Double, ByRef Yval() As Double, ByRef DIV As Double, ByRef MyG As MODgraphs.GraphSetting, ByRef MyDS As MODgraphs.DataSeriesSettings, ByRef SCLDraw As Double, ByRef Xplot As Double, Xo As Double, Yo As Double, ByRef Show_MinMaxB As Boolean, ByRef UnitS As String, ByRef [Type] As Integer, ByRef MyFillBrush As Brush, ByRef TurnValuesToPositive As Boolean, ByRef MyGS As MODgraphs.GraphSetting, ByRef iRound As Integer, ByRef MyFont As Font)
         Dim idx, iLast, iStep As Integer
-        Dim MyPen As New Pen(Color.Black)
+        Dim MyPen As Pen
         MyPen = MyDS.MyPen
         Dim X1, X2, Y1, Y2, Xzero, Ystart As Integer
         Dim BackBrush As New SolidBrush(Color.Black)
@@ -111,6 +111,7 @@ Partial Module MOD_InclinoViewer
                         ' This shares the PathLine object rather than copying it. Closing the
                         ' figure therefore also closes PathLine, which is why this case fills
                         ' without drawing the outline.
+                        PathFill.Dispose()
                         PathFill = PathLine
                         idx = iLast
                         Y2 = CInt(Yo + (MyG.Ymax - Yval(idx)) * SclY)
@@ -147,21 +148,20 @@ Partial Module MOD_InclinoViewer
                     Case 3
                 End Select
                 If MyDS.ShowArrows Then
-                    Dist = Math.Abs((Yval(0) - Yval(iLast)) * SclX)
+                    Dist = Math.Abs((Yval(0) - Yval(iLast)) * SclY)
                     ' iStep aims for roughly one arrow per 30 px of span. For example, Dist = 300
                     ' gives 10, and iLast = 50 then gives an arrow every 5th point. A span under
-                    ' 15 px makes this 0, and CInt of the infinite quotient on the next line
-                    ' throws, so the Catch also skips the markers and labels.
-                    iStep = CInt(Dist / 30)
+                    ' 15 px rounds this to 0, so it is raised to 1.
+                    iStep = Math.Max(CInt(Dist / 30), 1)
                     iStep = CInt(iLast / iStep)
                     iStep = Math.Max(iStep, 1)
                     ' Inward arrows run from each point to the zero axis, walking from the last
                     ' point back. Outward arrows run from the axis to the point.
                     If Not MyDS.ArrowsPointOut Then
                         For idx = iLast To 0 Step -iStep
-                            ' The threshold uses the undivided value times SCLDraw, not the
-                            ' plotted offset.
-                            If Math.Abs(VAL(idx) * SCLDraw) > 12 Then
+                            ' The threshold uses the plotted offset, the value divided by DIV
+                            ' times SCLDraw.
+                            If Math.Abs(VAL(idx) / DIV * SCLDraw) > 12 Then
                                 Y2 = CInt(Yo + (MyG.Ymax - Yval(idx)) * SclY)
                                 X2 = CInt(Xzero + VAL(idx) / DIV * SCLDraw)
                                 MODgraphs.Draw_Arrow_FromToGR(g, Type_RotB_Min, Type_RotB_Min, X2, Y2, Xzero, Y2, "", False, MyDS.MyPen.Color, MyFont)
@@ -169,7 +169,7 @@ Partial Module MOD_InclinoViewer
                         Next
                     Else
                         For idx = 0 To iLast Step iStep
-                            If Math.Abs(VAL(idx) * SCLDraw) > 12 Then
+                            If Math.Abs(VAL(idx) / DIV * SCLDraw) > 12 Then
                                 Y2 = CInt(Yo + (MyG.Ymax - Yval(idx)) * SclY)
                                 X2 = CInt(Xzero + VAL(idx) / DIV * SCLDraw)
                                 MODgraphs.Draw_Arrow_FromToGR(g, Type_RotB_Min, Type_RotB_Min, Xzero, Y2, X2, Y2, "", False, MyDS.MyPen.Color, MyFont)
@@ -248,6 +248,12 @@ Partial Module MOD_InclinoViewer
             Catch ex As Exception
             End Try
         End If
+        BackBrush.Dispose()
+        TextBrush.Dispose()
+        ZeroPen.Dispose()
+        PathLine.Dispose()
+        PathFill.Dispose()
+        PathExtra.Dispose()
     End Sub
 
     ''' <summary>
@@ -256,7 +262,7 @@ Partial Module MOD_InclinoViewer
     ''' </summary>
     Public Sub Draw_NewSinglePointGraphInst(ByRef g As Graphics, ByRef VAL() As Integer, ByRef Yval() As Double, ByRef DIV As Double, ByRef MyG As MODgraphs.GraphSetting, ByRef MyDS As MODgraphs.DataSeriesSettings, ByRef SCLDraw As Double, ByRef Xplot As Double, Xo As Double, Yo As Double, ByRef Show_MinMaxB As Boolean, ByRef UnitS As String, ByRef [Type] As Integer, ByRef MyFillBrush As Brush, ByRef TurnValuesToPositive As Boolean, ByRef MyGS As MODgraphs.GraphSetting, ByRef iRound As Integer, ByRef MyFont As Font)
         Dim idx, iLast, iStep As Integer
-        Dim MyPen As New Pen(Color.Black)
+        Dim MyPen As Pen
         MyPen = MyDS.MyPen
         Dim X1, X2, Y1, Y2, Xzero, Ystart As Integer
         Dim BackBrush As New SolidBrush(Color.Black)
@@ -332,6 +338,7 @@ Partial Module MOD_InclinoViewer
                         g.DrawLine(ZeroPen, X1, Y1, X2, Y2)
                         g.DrawPath(MyDS.MyPen, PathLine)
                     Case 1
+                        PathFill.Dispose()
                         PathFill = PathLine
                         idx = iLast
                         Y2 = CInt(Yo + (MyG.Ymax - Yval(idx)) * SclY)
@@ -365,13 +372,13 @@ Partial Module MOD_InclinoViewer
                     Case 3
                 End Select
                 If MyDS.ShowArrows Then
-                    Dist = Math.Abs((Yval(0) - Yval(iLast)) * SclX)
-                    iStep = CInt(Dist / 30)
+                    Dist = Math.Abs((Yval(0) - Yval(iLast)) * SclY)
+                    iStep = Math.Max(CInt(Dist / 30), 1)
                     iStep = CInt(iLast / iStep)
                     iStep = Math.Max(iStep, 1)
                     If Not MyDS.ArrowsPointOut Then
                         For idx = iLast To 0 Step -iStep
-                            If Math.Abs(VAL(idx) * SCLDraw) > 12 Then
+                            If Math.Abs(VAL(idx) / DIV * SCLDraw) > 12 Then
                                 Y2 = CInt(Yo + (MyG.Ymax - Yval(idx)) * SclY)
                                 X2 = CInt(Xzero + VAL(idx) / DIV * SCLDraw)
                                 MODgraphs.Draw_Arrow_FromToGR(g, Type_RotB_Min, Type_RotB_Min, X2, Y2, Xzero, Y2, "", False, MyDS.MyPen.Color, MyFont)
@@ -379,7 +386,7 @@ Partial Module MOD_InclinoViewer
                         Next
                     Else
                         For idx = 0 To iLast Step iStep
-                            If Math.Abs(VAL(idx) * SCLDraw) > 12 Then
+                            If Math.Abs(VAL(idx) / DIV * SCLDraw) > 12 Then
                                 Y2 = CInt(Yo + (MyG.Ymax - Yval(idx)) * SclY)
                                 X2 = CInt(Xzero + VAL(idx) / DIV * SCLDraw)
                                 MODgraphs.Draw_Arrow_FromToGR(g, Type_RotB_Min, Type_RotB_Min, Xzero, Y2, X2, Y2, "", False, MyDS.MyPen.Color, MyFont)
@@ -447,6 +454,12 @@ Partial Module MOD_InclinoViewer
             Catch ex As Exception
             End Try
         End If
+        BackBrush.Dispose()
+        TextBrush.Dispose()
+        ZeroPen.Dispose()
+        PathLine.Dispose()
+        PathFill.Dispose()
+        PathExtra.Dispose()
     End Sub
 
     Public Sub SetDefaultDataSeriesWallDisplacement(ByRef MyDS As MODgraphs.DataSeriesSettings, ResultTransparency As Integer)

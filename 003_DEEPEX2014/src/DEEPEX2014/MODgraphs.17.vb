@@ -157,12 +157,12 @@ Partial Module MODgraphs
                 End Select
 
                 If MyDS.ShowArrows Then
-                    LenText = Abs((Yval(0) - Yval(Ar)) * ScaleX)
+                    LenText = Abs((Yval(0) - Yval(Ar)) * ScaleY)
 
                     ' Roughly one arrow per 30 px of span: a span of 300 gives 10 arrows, so with
-                    ' Ar 50 every 5th point gets one. Max keeps the step at 1 or more when CInt
-                    ' rounds down to 0.
-                    Dim K2 As Integer = CInt(LenText / 30)
+                    ' Ar 50 every 5th point gets one. Max keeps the count and the step at 1 or more
+                    ' when CInt rounds down to 0.
+                    Dim K2 As Integer = Max(CInt(LenText / 30), 1)
                     K2 = CInt(Ar / K2)
                     K2 = Max(K2, 1)
                     ' Inward arrows run from the curve to the axis, and this walk starts at Ar, so
@@ -170,9 +170,9 @@ Partial Module MODgraphs
                     ' instead.
                     If MyDS.ArrowsPointOut = False Then
                         For i = Ar To 0 Step -K2
-                            ' Points whose scaled value stays within 12 get no arrow, which keeps
+                            ' Points whose plotted offset stays within 12 get no arrow, which keeps
                             ' the 10 px head from overrunning a short shaft.
-                            If Abs(VAL(i) * SCLDraw) > 12 Then
+                            If Abs(VAL(i) / DIV * SCLDraw) > 12 Then
                                 yn = CInt(Yo + (MyG.Ymax - Yval(i)) * ScaleY)
                                 xn = CInt(xZero + VAL(i) / DIV * SCLDraw)
                                 Draw_Arrow_FromToGR(g, 10, 10, xn, yn, xZero, yn, "", False, MyDS.MyPen.Color, MyFont)
@@ -180,7 +180,7 @@ Partial Module MODgraphs
                         Next i
                     Else
                         For i = 0 To Ar Step K2
-                            If Abs(VAL(i) * SCLDraw) > 12 Then
+                            If Abs(VAL(i) / DIV * SCLDraw) > 12 Then
                                 yn = CInt(Yo + (MyG.Ymax - Yval(i)) * ScaleY)
                                 xn = CInt(xZero + VAL(i) / DIV * SCLDraw)
                                 Draw_Arrow_FromToGR(g, 10, 10, xZero, yn, xn, yn, "", False, MyDS.MyPen.Color, MyFont)
@@ -445,9 +445,9 @@ Partial Module MODgraphs
                 End Select
 
                 If MyDS.ShowArrows Then
-                    LenText = Abs((Yval(0) - Yval(Ar)) * ScaleX)
+                    LenText = Abs((Yval(0) - Yval(Ar)) * ScaleY)
 
-                    Dim K2 As Integer = CInt(LenText / 30)
+                    Dim K2 As Integer = Max(CInt(LenText / 30), 1)
                     K2 = CInt(Ar / K2)
                     ' Here arrows appear only when the step exceeds 1, so when every point would
                     ' be used, none are drawn.
@@ -455,7 +455,7 @@ Partial Module MODgraphs
                         If MyDS.ArrowsPointOut = False Then
                             For i = Ar To 0 Step -K2
 
-                                If Abs(VAL(i, MyN) * SCLDraw) > 12 Then
+                                If Abs(VAL(i, MyN) / DIV * SCLDraw) > 12 Then
                                     yn = CInt(Yo + (MyG.Ymax - Yval(i)) * ScaleY)
                                     xn = CInt(xZero + VAL(i, MyN) / DIV * SCLDraw)
                                     Draw_Arrow_FromToGR(g, 10, 10, xn, yn, xZero, yn, "", False, MyDS.MyPen.Color, MyFont)
@@ -464,7 +464,7 @@ Partial Module MODgraphs
                             Next i
                         Else
                             For i = 0 To Ar Step K2
-                                If Abs(VAL(i, MyN) * SCLDraw) > 12 Then
+                                If Abs(VAL(i, MyN) / DIV * SCLDraw) > 12 Then
                                     yn = CInt(Yo + (MyG.Ymax - Yval(i)) * ScaleY)
                                     xn = CInt(xZero + VAL(i, MyN) / DIV * SCLDraw)
                                     Draw_Arrow_FromToGR(g, 10, 10, xZero, yn, xn, yn, "", False, MyDS.MyPen.Color, MyFont)

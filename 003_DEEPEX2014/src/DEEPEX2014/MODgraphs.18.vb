@@ -229,13 +229,13 @@ Partial Module MODgraphs
                 If MyDS.ShowArrows Then
                     ' Arrow spacing: span in pixels over 30 gives the arrow count, and the step is
                     ' points over that, e.g. 300 px and Iupperbound 40 give a step of 4.
-                    dXX = Abs((Yval(0) - Yval(Iupperbound)) * ScaleX)
-                    ii = dXX / 30
+                    dXX = Abs((Yval(0) - Yval(Iupperbound)) * ScaleY)
+                    ii = Math.Max(CInt(dXX / 30), 1)
                     ii = Iupperbound / ii
                     If ii < 1 Then ii = 1
                     If Not MyDS.ArrowsPointOut Then
                         For i = Iupperbound To 0 Step -(ii)
-                            If Abs(VAL(i, MyN) * SCLDraw) > 12 Then
+                            If Abs(VAL(i, MyN) / DIV * SCLDraw) > 12 Then
                                 y1 = Yo + (MyG.Ymax - Yval(i)) * ScaleY
                                 x1 = Xm + (VAL(i, MyN) / DIV * SCLDraw)
                                 Draw_Arrow_FromToGR(g, 10, 10, x1, y1, Xm, y1, "", False, MyDS.MyPen.Color, MyFont)
@@ -243,7 +243,7 @@ Partial Module MODgraphs
                         Next i
                     Else    'pointing out
                         For i = 0 To Iupperbound Step ii
-                            If Abs(VAL(i, MyN) * SCLDraw) > 12 Then
+                            If Abs(VAL(i, MyN) / DIV * SCLDraw) > 12 Then
                                 y1 = Yo + (MyG.Ymax - Yval(i)) * ScaleY
                                 x1 = Xm + (VAL(i, MyN) / DIV * SCLDraw)
                                 Draw_Arrow_FromToGR(g, 10, 10, Xm, y1, x1, y1, "", False, MyDS.MyPen.Color, MyFont)
@@ -551,16 +551,16 @@ Partial Module MODgraphs
                     ' The pixel span divided by 30 gives the arrow count, and the point step is
                     ' the point count divided by that. For example, a 300 px span gives 10 arrows,
                     ' and with Iupperbound 40 the step is 4. The step is never below 1.
-                    dXX = Abs((Yval(0) - Yval(Iupperbound)) * ScaleX)
-                    ii = dXX / 30
+                    dXX = Abs((Yval(0) - Yval(Iupperbound)) * ScaleY)
+                    ii = Math.Max(CInt(dXX / 30), 1)
                     ii = Iupperbound / ii
                     If ii < 1 Then ii = 1
                     If Not MyDS.ArrowsPointOut Then
                         ' Inward arrows run from the value to the axis, walking from the last
                         ' point. Outward arrows run from the axis to the value.
                         For i = Iupperbound To 0 Step -(ii)
-                            ' Points where |VAL*SCLDraw| is 12 or less get no arrow.
-                            If Abs(VAL(i, MyN) * SCLDraw) > 12 Then
+                            ' Points where |VAL/DIV*SCLDraw| is 12 or less get no arrow.
+                            If Abs(VAL(i, MyN) / DIV * SCLDraw) > 12 Then
                                 y1 = Yo + (MyG.Ymax - Yval(i)) * ScaleY
                                 x1 = Xm + (VAL(i, MyN) / DIV * SCLDraw)
                                 Draw_Arrow_FromToGR(g, 10, 10, x1, y1, Xm, y1, "", False, MyDS.MyPen.Color, MyFont)
@@ -568,7 +568,7 @@ Partial Module MODgraphs
                         Next i
                     Else    'pointing out
                         For i = 0 To Iupperbound Step ii
-                            If Abs(VAL(i, MyN) * SCLDraw) > 12 Then
+                            If Abs(VAL(i, MyN) / DIV * SCLDraw) > 12 Then
                                 y1 = Yo + (MyG.Ymax - Yval(i)) * ScaleY
                                 x1 = Xm + (VAL(i, MyN) / DIV * SCLDraw)
                                 Draw_Arrow_FromToGR(g, 10, 10, Xm, y1, x1, y1, "", False, MyDS.MyPen.Color, MyFont)

@@ -184,21 +184,20 @@ Partial Module MODgraphs
                 End Select
 
                 If MyDS.ShowArrows Then
-                    ' About one arrow per 30 px of the span |Yval(0) − Yval(ii)|·ScaleX. ii2 first
+                    ' About one arrow per 30 px of the span |Yval(0) − Yval(ii)|·ScaleY. ii2 first
                     ' holds the arrow count, then the index step. For example, a 300 px span gives
-                    ' 10 arrows, and with ii = 200 the step is 20. A span of 15 px or less rounds
-                    ' the count to 0. The division result then cannot be converted to Integer, and
-                    ' the throw skips the markers and labels.
-                    Y = Math.Abs((Yval(0) - Yval(ii)) * ScaleX)
-                    ii2 = Y / 30
+                    ' 10 arrows, and with ii = 200 the step is 20. The count and the step are at
+                    ' least 1.
+                    Y = Math.Abs((Yval(0) - Yval(ii)) * ScaleY)
+                    ii2 = Math.Max(CInt(Y / 30), 1)
 
-                    ii2 = ii / ii2
+                    ii2 = Math.Max(CInt(ii / ii2), 1)
                     ' Inward arrows run from the curve to the axis, starting at the last depth.
                     ' Outward arrows run from the axis to the curve, starting at the first depth.
-                    ' Points where |VAL·SCLDraw| is 12 or less get no arrow.
+                    ' Points where |VAL/DIV·SCLDraw| is 12 or less get no arrow.
                     If Not MyDS.ArrowsPointOut Then
                         For i = ii To 0 Step -ii2
-                            If Math.Abs(VAL1(i, MyN) * SCLDraw) > 12 Then
+                            If Math.Abs(VAL1(i, MyN) / DIV * SCLDraw) > 12 Then
                                 Y2 = Yo + (MyG.Ymax - Yval(i)) * ScaleY
                                 X2 = XP1 + VAL1(i, MyN) / DIV * SCLDraw
                                 Draw_Arrow_FromToGR(g, 10, 10, X2, Y2, XP1, Y2, "", False, MyDS.MyPen.Color, MyFont)
@@ -206,7 +205,7 @@ Partial Module MODgraphs
                         Next
                     Else
                         For i = 0 To ii Step ii2
-                            If Math.Abs(VAL1(i, MyN) * SCLDraw) > 12 Then
+                            If Math.Abs(VAL1(i, MyN) / DIV * SCLDraw) > 12 Then
                                 Y2 = Yo + (MyG.Ymax - Yval(i)) * ScaleY
                                 X2 = XP1 + VAL1(i, MyN) / DIV * SCLDraw
                                 Draw_Arrow_FromToGR(g, 10, 10, XP1, Y2, X2, Y2, "", False, MyDS.MyPen.Color, MyFont)
@@ -496,13 +495,13 @@ Partial Module MODgraphs
 
 
                 If MyDS.ShowArrows Then
-                    Y = Math.Abs((Yval(0) - Yval(ii)) * ScaleX)
-                    ii2 = Y / 30
+                    Y = Math.Abs((Yval(0) - Yval(ii)) * ScaleY)
+                    ii2 = Math.Max(CInt(Y / 30), 1)
 
-                    ii2 = ii / ii2
+                    ii2 = Math.Max(CInt(ii / ii2), 1)
                     If Not MyDS.ArrowsPointOut Then
                         For i = ii To 0 Step -ii2
-                            If Math.Abs(VAL(i, MyN) * SCLDraw) > 12 Then
+                            If Math.Abs(VAL(i, MyN) / DIV * SCLDraw) > 12 Then
                                 Y2 = Yo + (MyG.Ymax - Yval(i)) * ScaleY
                                 X2 = XP1 + VAL(i, MyN) / DIV * SCLDraw
                                 If Not DoNotInclude(i, MyN) Then Draw_Arrow_FromToGR(g, 10, 10, X2, Y2, XP1, Y2, "", False, MyDS.MyPen.Color, MyFont)
@@ -510,7 +509,7 @@ Partial Module MODgraphs
                         Next
                     Else
                         For i = 0 To ii Step ii2
-                            If Math.Abs(VAL(i, MyN) * SCLDraw) > 12 Then
+                            If Math.Abs(VAL(i, MyN) / DIV * SCLDraw) > 12 Then
                                 Y2 = Yo + (MyG.Ymax - Yval(i)) * ScaleY
                                 X2 = XP1 + VAL(i, MyN) / DIV * SCLDraw
                                 If Not DoNotInclude(i, MyN) Then Draw_Arrow_FromToGR(g, 10, 10, XP1, Y2, X2, Y2, "", False, MyDS.MyPen.Color, MyFont)
