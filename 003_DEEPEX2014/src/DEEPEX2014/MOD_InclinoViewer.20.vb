@@ -285,16 +285,22 @@ Error1:
                     Case "Show_TimeLineOnSite"
                         Show_TimeLineOnSite = CBool(node.InnerText)
                     Case "DisplayDate"
-                        value = CDbl(node.InnerText)
-                        DisplayDate = DateTime.FromOADate(value)
+                        If IsNumeric(node.InnerText) Then
+                            value = CDbl(node.InnerText)
+                            DisplayDate = DateTime.FromOADate(value)
+                        End If
                     Case "TimeLineStart"
-                        value = CDbl(node.InnerText)
-                        TimeLineStart = DateTime.FromOADate(value)
-                        startFound = True
+                        If IsNumeric(node.InnerText) Then
+                            value = CDbl(node.InnerText)
+                            TimeLineStart = DateTime.FromOADate(value)
+                            startFound = True
+                        End If
                     Case "TimeLineEnd"
-                        value = CDbl(node.InnerText)
-                        TimeLineEnd = DateTime.FromOADate(value)
-                        endFound = True
+                        If IsNumeric(node.InnerText) Then
+                            value = CDbl(node.InnerText)
+                            TimeLineEnd = DateTime.FromOADate(value)
+                            endFound = True
+                        End If
                     Case "TimeLineInterval"
                         TimeLineInterval = CInt(node.InnerText)
                     Case "ShowSectionNextToPlan"
