@@ -134,6 +134,7 @@ Partial Module MOD_InclinoViewer ' *********************************************
             End If
 
             myPen.Color = color.Black
+            myPen.Dispose()
 
 
 
