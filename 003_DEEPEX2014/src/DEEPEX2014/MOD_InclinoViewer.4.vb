@@ -193,8 +193,10 @@ Partial Module MOD_InclinoViewer
             NodeName = "List"
             TopoPointReportInstance.WriteFile(MyDir, NodeName, Me.TopoReportInstances)
 
-            ' TopoAlerts.xml is written only for a non-empty list, so when the list is Nothing or
-            ' empty any existing file stays on disk and is read back on the next load.
+            ' TopoAlerts.xml is written only for a non-empty list; when the list is Nothing or
+            ' empty any existing file is removed so it is not read back on the next load.
+            Dim myTopoAlertsFile As String = MyDir + "\_TOPOALERTS\" + "TopoAlerts.xml"
+            If (TopoAlertLimitSets Is Nothing OrElse TopoAlertLimitSets.Count = 0) AndAlso My.Computer.FileSystem.FileExists(myTopoAlertsFile) Then My.Computer.FileSystem.DeleteFile(myTopoAlertsFile)
             If TopoAlertLimitSets IsNot Nothing Then
                 If TopoAlertLimitSets.Count > 0 Then
                     Dim myFileA = MyDir + "\_TOPOALERTS\" + "TopoAlerts.xml"
