@@ -304,6 +304,7 @@ Partial Module MOD_InclinoViewer
                     End If
                 End If
             Next
+            penSite.Dispose()
         End Sub
 
         Public Sub CreateNewInclinometer(ByRef nam1 As String)
