@@ -561,7 +561,7 @@ L0:
         ''' </summary>
         Public Sub GenerateFromInclinometerZone(ByRef j As Integer, ByRef MyI As Inclino)
             ' Any error, for example Readings being Nothing or zone j missing, ends the method
-            ' silently. The arrays may then be left partly filled.
+            ' silently. Both arrays are then cleared to Nothing.
             On Error GoTo L0
             Dim ng% = -1
             Dim k%
@@ -610,6 +610,10 @@ L0:
                 Next
             End If
 L0:
+            If Err.Number <> 0 Then
+                VAL = Nothing
+                Xdate = Nothing
+            End If
         End Sub
 
     End Class
