@@ -87,7 +87,7 @@ Partial Module MOD_InclinoViewer
                             Case Is = "name" : Name = xnode.ChildNodes(i).InnerText
                             Case Is = "idate" : iDate = xnode.ChildNodes(i).InnerText
                             Case Is = "alpha" : alpha = fromNorth(xnode.ChildNodes(i).InnerText)
-                            Case Is = " delta" : delta = fromNorth(xnode.ChildNodes(i).InnerText)
+                            Case Is = "delta" : delta = fromNorth(xnode.ChildNodes(i).InnerText)
                             Case Is = "omega" : omega = fromNorth(xnode.ChildNodes(i).InnerText)
                             ' Element text is converted implicitly using the current culture, so
                             ' numbers must be written in that culture's format.
