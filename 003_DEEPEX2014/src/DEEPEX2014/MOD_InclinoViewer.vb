@@ -342,6 +342,8 @@ Partial Public Module MOD_InclinoViewer
         Dim gZoomImage As Graphics = Graphics.FromImage(ZoomImage)
         gZoomImage.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
         g.DrawImage(ZoomImage, Xo, Yo)
+        gZoomImage.Dispose()
+        ZoomImage.Dispose()
 
     End Sub
     Public Sub ZoomImage(ByRef ZoomValue As Double, _
