@@ -77,7 +77,7 @@ Public Module MOD_Lagging
                 TS = Nothing
             Else
                 ' Each slot gets a placeholder first so FromString always has an object to fill.
-                ' If a record fails, the rest keep their placeholders and n stops where parsing
+                ' If a record fails, the error goes on to the caller and n stops where parsing
                 ' failed.
                 ReDim Preserve TS(NT)
                 For i = 0 To NT
@@ -95,6 +95,7 @@ Public Module MOD_Lagging
             Next
         Catch ex As Exception
             ne = ne
+            Throw
         End Try
 
     End Sub
@@ -314,6 +315,7 @@ Public Module MOD_Lagging
             Next
         Catch ex As Exception
             ne = ne
+            Throw
         End Try
 
     End Sub
@@ -918,7 +920,7 @@ ONLY_USE_WALL_SECTION:
             S(16, i) = "N/A"
 
             If ST(i).BaseWallIsActive Then
-                If MyW.WallType = 0 Then
+                If MyW.WallType = 0 Or (MyW.WallType = 2 And Not MyW.UseReinforcement) Then
                     If MyW.WallType = 2 Then
                         S(1, i) = "secondary pile"
                         S(2, i) = "N/A"
@@ -994,7 +996,7 @@ ONLY_USE_WALL_SECTION:
                                     S(2, i) = CStr(Math.Round(P3.TimberLaggingSections(WSEC(SecID).LagIndex_Timber).Thick, 5))
                                     S(3, i) = CStr(Math.Round(P3.TimberLaggingSections(WSEC(SecID).LagIndex_Timber).Sxx, 5))
                                     S(4, i) = "N/A"
-                                    S(5, i) = "Timber: " + P3.Timber(P3.TimberLaggingSections(MyW.LagIndex_Timber).TimberMat_Index).Name
+                                    S(5, i) = "Timber: " + P3.Timber(P3.TimberLaggingSections(WSEC(SecID).LagIndex_Timber).TimberMat_Index).Name
                                 Case 1
                                     S(1, i) = P3.ConcreteLaggingSections(WSEC(SecID).LagIndex_Conc).MySlab.Name
                                     S(2, i) = CStr(Math.Round(P3.ConcreteLaggingSections(WSEC(SecID).LagIndex_Conc).MySlab.H, 5))
@@ -1155,11 +1157,12 @@ ONLY_USE_WALL_SECTION:
                 Case 1
                     'concrete lagging slab
                     If DR_Side > 0 Then UNLOAD = False Else UNLOAD = True
-                    Dim FC As Double
+                    Dim FC, F1 As Double
                     FC = ConcreteCodes(p3.DesignSections(0).ConcCodeIndex).Fb
+                    F1 = p3.ConcreteLaggingSections(WSEC(WID).LagIndex_Conc).MySlab.Bf * MyI.ConvDX ' width of strip in m
                     VRF = VFrFvc_ACI318(0, p3.ConcreteLaggingSections(WSEC(WID).LagIndex_Conc).MySlab.Fc, 0.85, MyI.UnitSystem, MyI, True, False)
-                    MCAP = Mu_RectConc(p3.ConcreteLaggingSections(WSEC(WID).LagIndex_Conc).MySlab, RZ, UNLOAD, MyI.UnitSystem, FC)
-                    VCAP = Vconc_Cap_Slab(p3.ConcreteLaggingSections(WSEC(WID).LagIndex_Conc).MySlab, 0.0, 2, 0.0, MyI)
+                    MCAP = Mu_RectConc(p3.ConcreteLaggingSections(WSEC(WID).LagIndex_Conc).MySlab, RZ, UNLOAD, MyI.UnitSystem, FC) / F1 'convert capacity to shear and moment per unit width
+                    VCAP = Vconc_Cap_Slab(p3.ConcreteLaggingSections(WSEC(WID).LagIndex_Conc).MySlab, 0.0, 2, 0.0, MyI) / F1
 
                 Case 2
                     'steel plate
@@ -1260,7 +1263,7 @@ ONLY_USE_WALL_SECTION:
 
         If DR_Side = 1 Then  '*****   DR_SIDE = 1 ==> Loading on RightSide...
             For RL = 0 To MyWLres.Nd
-                If MyW.EL(RL) < LD Then Exit For  'There is no more loading for the wall
+                If MyWLres.RES.EL(RL) < LD Then Exit For  'There is no more loading for the wall
                 If MyWLres.RES.EL(RL) < MyW.Bottom Then Exit For 'element is not active (below bottom of wall element)
                 If MyWLres.RES.EL(RL) > MyW.Top Then Continue For   'element is not active (above top of wall element)
 
@@ -1296,7 +1299,7 @@ ONLY_USE_WALL_SECTION:
 
         LagP = 0.0
         If PHI <> 0 Then
-            THETA_h = MyWres.RES.LagPressure(MyN) * TL / 2.0 * Math.Sin(PHI)
+            THETA_h = MyWE.LagPressure(MyN) * TL / 2.0 * Math.Sin(PHI)
 
             If DR_Side = 1 Then
                 LagP = -THETA_h
