@@ -16,6 +16,7 @@ Module MOD_Languages
                 FileClose(11)
                 FileOpen(11, STR_File, OpenMode.Input)
             Catch ex1 As Exception
+                Throw
             End Try
         End Try
 
@@ -37,9 +38,9 @@ Module MOD_Languages
         nn = nn + 2
 
         ' Row 0 holds keys, row 1 the chosen language's text.
-        ReDim T(1, L - 1)
+        ReDim T(1, L - 2)
 
-        For i = 0 To L - 1
+        For i = 0 To L - 2
             k = STR_Total.IndexOf(Chr(9), nn)
             STR_File = STR_Total.Substring(nn, k - nn)
             T(0, i) = STR_File
