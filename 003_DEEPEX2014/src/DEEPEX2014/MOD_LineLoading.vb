@@ -153,7 +153,7 @@ Public Module MOD_LineLoading
             ' The new stage is overwritten by a copy of the stage before it, so the q1 and q2
             ' values of 1.0 set above do not survive.
             Load.Add(L1)
-            If Load.Count > 0 Then
+            If Load.Count > 1 Then
                 Dim i1 = Load.Count - 1 - 1
                 Dim i2 = i1 + 1
                 CopyStage(i1, i2)
@@ -462,6 +462,8 @@ Public Module MOD_LineLoading
             y1 *= U.L
             x2 *= U.L
             y2 *= U.L
+            z1 *= U.L
+            z2 *= U.L
             For Each st In Load
                 st.ModifyUnits(U, DoRound)
             Next
@@ -488,9 +490,11 @@ Public Module MOD_LineLoading
 
         Public Sub SetActive(ByVal val As Boolean, ByVal i1 As Integer, ByVal i2 As Integer)
             Dim kTo As Integer = Load.Count - 1
-            ' The list is only extended when IsSameAllStages is False, because
-            ' AdjustForNumberOfStages exits early otherwise.
-            If i2 > kTo Then AdjustForNumberOfStages(i2)
+            ' The list is extended up to i2 with copies of the last stage, whatever the value
+            ' of IsSameAllStages.
+            For i As Integer = kTo + 1 To i2
+                AddStage()
+            Next
             For i As Integer = i1 To i2
                 Load(i).IsActive = val
             Next
