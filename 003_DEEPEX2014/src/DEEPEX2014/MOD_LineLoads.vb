@@ -57,6 +57,7 @@ Public Module MOD_LineLoads
                 L2.X = X
                 L2.Type = Type
                 L2.ElasticityEquation = ElasticityEquation
+                L2.CutOffAboveElevation = CutOffAboveElevation
                 For i = 0 To nSTMAX
                     L2.IsActive(i) = IsActive(i)
                     L2.Z(i) = Z(i)
