@@ -277,6 +277,7 @@ Public Module MOD_LineResults3d
                 ROWS(7, I) = Math.Round(st.MaxResults.ShearStrainZ * 100, 3)
                 ROWS(8, I) = Math.Round(st.MaxResults.ShearStrainH * 100, 3)
                 ROWS(9, I) = Math.Round(st.MaxResults.CategoryScore, 3)
+                ROWS(10, I) = Math.Round(st.DamageLengthProduct, 2)
 
             Next
             I += 1
