@@ -530,6 +530,7 @@ Public Module MOD_Localization
         ' bytes on disk must match the encoding chosen here.
         reader = New StreamReader(locDir, Encoding.Default)
         If CurrentLanguage.id = 2 Or CurrentLanguage.id = 3 Then
+            reader.Close()
             reader = New StreamReader(locDir, Encoding.UTF8)
         End If
 
@@ -539,6 +540,8 @@ Public Module MOD_Localization
         Catch ex As Exception
             MessageBox.Show("Language file not loaded due to an error", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
+        Finally
+            reader.Close()
         End Try
 
         ' Clearing happens only after a successful parse. A file that fails to load therefore
@@ -1243,7 +1246,7 @@ Public Module MOD_Localization
 
         Try
             Dim newForm As New FRM_TableResults(xmlDoc, formsNode)
-
+            newForm.Dispose()
         Catch ex As Exception
             Console.WriteLine(ex.ToString())
         End Try
@@ -2287,7 +2290,7 @@ Public Module MOD_Localization
         ElseIf TypeOf (currentControl) Is Elegant.Ui.DropDown Then
             type = "dropdown"
 
-        ElseIf TypeOf (currentControl) Is Elegant.Ui.DropDown Then
+        ElseIf TypeOf (currentControl) Is Elegant.Ui.ComboBox Then
             type = "combobox"
             isParentContainer = True
 
