@@ -56,33 +56,33 @@ Namespace DEEPEX2014
                         iArg = "attempting to parse date in file"
                         rstring = dString & " " & tString
                         If MyI.GeokonDateFormat = MOD_InclinoViewer.Inclino.GeotechType.Esp Then
-                            ' With a Nothing provider the current culture applies, and "/" in each
-                            ' pattern means that culture's date separator. Every pattern that
+                            ' With the invariant culture, "/" in each pattern matches a literal
+                            ' slash. Every pattern that
                             ' matches overwrites R.MyDate, so the last successful one wins.
                             If DateTime.TryParseExact(rstring, "DD/MM/YYYY HH:mm",
-                           Nothing, Globalization.DateTimeStyles.None, TheDate) Then
+                           Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, TheDate) Then
                                 R.MyDate = TheDate : OK = True
                             End If
                             If DateTime.TryParseExact(rstring, "dd/MM/yy HH:mm",
-           Nothing, Globalization.DateTimeStyles.None, TheDate) Then
+           Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, TheDate) Then
                                 R.MyDate = TheDate : OK = True
                             End If
 
                             If DateTime.TryParseExact(rstring, "dd/MM/yyyy HH:mm",
-                           Nothing, Globalization.DateTimeStyles.None, TheDate) Then
+                           Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, TheDate) Then
                                 R.MyDate = TheDate : OK = True
                             End If
                         Else
                             If DateTime.TryParseExact(rstring, "MM/dd/yyyy HH:mm",
-                           Nothing, Globalization.DateTimeStyles.None, TheDate) Then
+                           Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, TheDate) Then
                                 R.MyDate = TheDate : OK = True
                             End If
                             If DateTime.TryParseExact(rstring, "MM/dd/yy HH:mm",
-           Nothing, Globalization.DateTimeStyles.None, TheDate) Then
+           Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, TheDate) Then
                                 R.MyDate = TheDate : OK = True
                             End If
                             If DateTime.TryParseExact(rstring, "MM/DD/yyyy HH:mm",
-                           Nothing, Globalization.DateTimeStyles.None, TheDate) Then
+                           Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, TheDate) Then
                                 R.MyDate = TheDate : OK = True
                             End If
                         End If
@@ -151,8 +151,8 @@ Namespace DEEPEX2014
                             R.Va(ThisPt) = RowA : R.Vb(ThisPt) = RowB
                             If Fr.EndOfStream Then
                                 If ThisPt > 0 Then
-                                    For Corr = ThisPt + 1 To 0 Step -1
-                                        R.Z(Corr) = R.Z(ThisPt) - MyI.DepthStp
+                                    For Corr = ThisPt - 1 To 0 Step -1
+                                        R.Z(Corr) = R.Z(Corr + 1) - MyI.DepthStp
                                         R.EL(Corr) = MyI.Z_Point - R.Z(Corr)
                                     Next
                                     Exit For
@@ -181,6 +181,7 @@ Namespace DEEPEX2014
                 Catch ex As Exception
                     EchoError &= "Error on inclinometer " & MyI.Name & " " & Reports.lstr(402) & ": " & iRead & vbNewLine
                     EchoError &= " Error in " & iArg & vbNewLine & ex.ToString
+                    If R Is Nothing Then R = New MOD_InclinoViewer.Reading
                     R.disregardReading = True
                 End Try
             End Function
@@ -288,15 +289,15 @@ Namespace DEEPEX2014
                         iArg = "attempting to parse date in file"
                         rstring = dString & " " & tString
                         If DateTime.TryParseExact(rstring, "DD/MM/YYYY HH:mm",
-                           Nothing, Globalization.DateTimeStyles.None, TheDate) Then
+                           Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, TheDate) Then
                             R.MyDate = TheDate : OK = True
                         End If
                         If DateTime.TryParseExact(rstring, "dd/MM/yy HH:mm",
-           Nothing, Globalization.DateTimeStyles.None, TheDate) Then
+           Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, TheDate) Then
                             R.MyDate = TheDate : OK = True
                         End If
                         If DateTime.TryParseExact(rstring, "dd/MM/yyyy HH:mm",
-                           Nothing, Globalization.DateTimeStyles.None, TheDate) Then
+                           Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, TheDate) Then
                             R.MyDate = TheDate : OK = True
                         End If
 
@@ -409,6 +410,7 @@ Namespace DEEPEX2014
                 Catch ex As Exception
                     EchoError &= "Error on inclinometer " & MyI.Name & " " & Reports.lstr(402) & ": " & iRead & vbNewLine
                     EchoError &= " Error in " & iArg & vbNewLine & ex.ToString
+                    If R Is Nothing Then R = New MOD_InclinoViewer.Reading
                     R.disregardReading = True
                 End Try
             End Function

@@ -439,7 +439,7 @@ Partial Module MOD_TiltMeter
             If gTime.Length = 4 Then gTime = "0" + gTime
 
             Dim OutDate As DateTime
-            If DateTime.TryParseExact(xdate + " " + gTime, "MM/dd/yyyy HH:mm:ss", Nothing, Nothing, OutDate) Then
+            If DateTime.TryParseExact(xdate + " " + gTime, "MM/dd/yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture, Nothing, OutDate) Then
                 ''# do nothing
             End If
             Return OutDate
@@ -479,7 +479,7 @@ Partial Module MOD_TiltMeter
             If gTime.Length = 4 Then gTime = "0" + gTime
 
             Dim OutDate As DateTime
-            If DateTime.TryParseExact(xdate + " " + gTime, "MM/dd/yyyy HH:mm:ss", Nothing, Nothing, OutDate) Then
+            If DateTime.TryParseExact(xdate + " " + gTime, "MM/dd/yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture, Nothing, OutDate) Then
                 ''# do nothing
             End If
             Return OutDate
