@@ -4,6 +4,7 @@ Imports System.Xml
 Imports System.Math
 Imports System.Net
 Imports System.Drawing.Drawing2D
+Imports System.Globalization
 
 Namespace DEEPEX2014
 Public Module MOD_MapReferences
@@ -70,6 +71,9 @@ Public Module MOD_MapReferences
             M.RefX = Me.RefX
             M.RefY = Me.RefY
             M.RefZm = Me.RefZm
+            M.RefZoomLevel = Me.RefZoomLevel
+            M.MapType = Me.MapType
+            M.MapExists = Me.MapExists
             M.MapSourceType = Me.MapSourceType
             M.MapImageIsVisible = Me.MapImageIsVisible
             M.MapGetHeight = Me.MapGetHeight
@@ -147,13 +151,13 @@ Public Module MOD_MapReferences
             ' metres. Any other heading uses the form carrying heading h and a tilt of 35, with
             ' RefZm rescaled first.
             If Math.Round(RefTheta, 0) = 0 Then
-                ' Numbers are joined using the current culture's formatting, and the URL needs a
+                ' Numbers are formatted with the invariant culture, since the URL needs a
                 ' period as decimal separator.
-                myStr = myStr & Math.Round(RefLatitude, 7) & "," & Math.Round(RefLongitude, 7) & "," & Math.Round(RefZm, 1) & "m" & "/data=!3m1!1e3"
+                myStr = myStr & Math.Round(RefLatitude, 7).ToString(CultureInfo.InvariantCulture) & "," & Math.Round(RefLongitude, 7).ToString(CultureInfo.InvariantCulture) & "," & Math.Round(RefZm, 1).ToString(CultureInfo.InvariantCulture) & "m" & "/data=!3m1!1e3"
             Else
                 Dim ZoomLevel1 As Double = 1.5888 * RefZm - 0.0306
 
-                myStr = myStr & Math.Round(RefLatitude, 7) & "," & Math.Round(RefLongitude, 7) & "," & Math.Round(ZoomLevel1, 0) & "a,35y," & Math.Round(RefTheta, 0) & "h/data=!3m1!1e3"
+                myStr = myStr & Math.Round(RefLatitude, 7).ToString(CultureInfo.InvariantCulture) & "," & Math.Round(RefLongitude, 7).ToString(CultureInfo.InvariantCulture) & "," & Math.Round(ZoomLevel1, 0).ToString(CultureInfo.InvariantCulture) & "a,35y," & Math.Round(RefTheta, 0).ToString(CultureInfo.InvariantCulture) & "h/data=!3m1!1e3"
 
             End If
             Return myStr
@@ -164,7 +168,7 @@ Public Module MOD_MapReferences
         Public Function Query2Dbase() As String
             Dim myStr As String
             myStr = "https://www.google.com/maps/@"
-            myStr = myStr & Math.Round(RefLatitude, 7) & "," & Math.Round(RefLongitude, 7) & "," & Math.Round(RefZm, 0) & "m"
+            myStr = myStr & Math.Round(RefLatitude, 7).ToString(CultureInfo.InvariantCulture) & "," & Math.Round(RefLongitude, 7).ToString(CultureInfo.InvariantCulture) & "," & Math.Round(RefZm, 0).ToString(CultureInfo.InvariantCulture) & "m"
             Return myStr
 
         End Function
@@ -246,6 +250,7 @@ Public Module MOD_MapReferences
             G = Graphics.FromImage(m)
             G.CopyFromScreen(MyForm.PointToScreen(New Point(0, 0)), New Point(0, 0), New Size(MyForm.Width, MyForm.Height))
             G.Dispose()
+            MyForm.Dispose()
             Return m
 
         End Function
@@ -256,7 +261,12 @@ Public Module MOD_MapReferences
             If My.Computer.FileSystem.FileExists(TargetFileName) = False Then Exit Sub
             ' Img must be set whenever the temporary map file exists, because only the file is
             ' checked before Img.Clone.
-            Me.DrawImageWithGeoref(gr, Xo, Yo, MyG, MyWidth, MyHeight, MyI, Me.Img.Clone)
+            Dim ImgCopy As Bitmap = CType(Me.Img.Clone, Bitmap)
+            Try
+                Me.DrawImageWithGeoref(gr, Xo, Yo, MyG, MyWidth, MyHeight, MyI, ImgCopy)
+            Finally
+                ImgCopy.Dispose()
+            End Try
         End Sub
         Public Sub DrawImageWithGeoref(ByRef gr As Graphics, ByRef Xo As Integer, ByRef Yo As Integer, ByRef MyG As MODgraphs.GraphSetting, ByRef MyWidth As Integer, ByRef MyHeight As Integer, ByRef MyI As MODprojectInfo.ProjectInformation, ByRef img As Bitmap)
             Dim MyImage As Bitmap = img
@@ -304,6 +314,8 @@ Public Module MOD_MapReferences
             gr.Transform = drawMatrix
             gr.DrawImage(MyImage, 0, 0)
             gr.Transform = tx
+            tx.Dispose()
+            drawMatrix.Dispose()
 
 
         End Sub
@@ -692,7 +704,7 @@ Public Module MOD_MapReferences
         Public Shared Function LatitudeToLength(ByRef LATITUDE As Double, ByRef MyI As MODprojectInfo.ProjectInformation) As Double
             ' Example: 1° gives 10020 × 1000 / 90 ≈ 111333 m.
             Dim LL As Double = (10020) * LATITUDE * 1000 / (90) 'in meters
-            If MyI.UnitSystem = 1 Then LL = LL * 3.2804
+            If MyI.UnitSystem = 1 Then LL = LL * 3.28084
             Return LL
         End Function
         Public Shared Function DistanceToLatitude(ByRef L As Double, ByRef MyI As MODprojectInfo.ProjectInformation) As Double
@@ -720,14 +732,14 @@ Public Module MOD_MapReferences
             Dim ear As Double = 6378137 '// Earth semi-major axis in meters
             ' Length of one degree at this latitude, in metres. Example: latitude 0 gives π ×
             ' 6378137 / 180 ≈ 111319.5, so an L of 1000 m is about 0.00898°.
-            Dim DXPIXP As Double = (Math.PI * ear / (180 * Math.Sqrt(1 - 0.00669437999014 * Math.Pow(Math.Sin(PX), 2))))
+            Dim DXPIXP As Double = (Math.PI * ear * Math.Cos(PX) / (180 * Math.Sqrt(1 - 0.00669437999014 * Math.Pow(Math.Sin(PX), 2))))
             If MyI.UnitSystem = 1 Then DXPIXP = DXPIXP * 3.280839895013123
             Dim difLONG As Double = L / DXPIXP
             Return difLONG
         End Function
         Public Function ToNode3D(ByRef xLNG As Double, ByRef yLAT As Double, ByRef MyI As MODprojectInfo.ProjectInformation, ByVal MyZ As Double) As MOD_RC_Slab.Node3D
-            Dim RefPoint As Dpoint = LatLngToXY(New Dpoint With {.X = RefLongitude, .Y = RefLatitude})
-            Dim TargetPoint As Dpoint = LatLngToXY(New Dpoint With {.X = xLNG, .Y = yLAT})
+            Dim RefPoint As Dpoint = LatLngToXY(New Dpoint With {.X = RefLatitude, .Y = RefLongitude})
+            Dim TargetPoint As Dpoint = LatLngToXY(New Dpoint With {.X = yLAT, .Y = xLNG})
             Dim xLocal As Double = TargetPoint.X - RefPoint.X
             Dim yLocal As Double = TargetPoint.Y - RefPoint.Y
             Return New MOD_RC_Slab.Node3D With {.X = xLocal, .Y = yLocal, .Z = MyZ}

@@ -497,7 +497,7 @@ Public Module MOD_RoutingCalculator
 
             Dim difx, dify As Double
             difx = MapReference.DistanceToLongitudeDifferenceDegrees(P3.MapRef.RefLatitude, e.X - P3.MapRef.RefX, P3.GeneralInfo)
-            dify = MapReference.DistanceToLongitudeDifferenceDegrees(P3.MapRef.RefLatitude, e.Y - P3.MapRef.RefY, P3.GeneralInfo)
+            dify = MapReference.DistanceToLatitude(e.Y - P3.MapRef.RefY, P3.GeneralInfo)
 
             Dim Xproj As Double = P3.MapRef.RefLongitude + difx
             Dim Yproj As Double = P3.MapRef.RefLatitude + dify
@@ -513,7 +513,7 @@ Public Module MOD_RoutingCalculator
 
             Dim difx, dify As Double
             difx = MapReference.DistanceToLongitudeDifferenceDegrees(P3.MapRef.RefLatitude, e.X - P3.MapRef.RefX, P3.GeneralInfo)
-            dify = MapReference.DistanceToLongitudeDifferenceDegrees(P3.MapRef.RefLatitude, e.Y - P3.MapRef.RefY, P3.GeneralInfo)
+            dify = MapReference.DistanceToLatitude(e.Y - P3.MapRef.RefY, P3.GeneralInfo)
 
             Dim Xproj As Double = P3.MapRef.RefLongitude + difx
             Dim Yproj As Double = P3.MapRef.RefLatitude + dify
