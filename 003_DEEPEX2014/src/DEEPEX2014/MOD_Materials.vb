@@ -286,6 +286,7 @@ Public Module MOD_Materials
         Else
             ' Scales Ft(0) by the ratio of the fc factors of unit system 2 and unit system MyU, so
             ' it can be compared with the system-2 table.
+            Fys = UnitConvert(1).fc / UnitConvert(MyU - 1).fc
             x = S.Ft(0) * UnitConvert(1).fc / UnitConvert(MyU - 1).fc
             ReDim TTT(2), FFU(2)
             FFU(0) = 360 : TTT(0) = 240
@@ -2396,8 +2397,8 @@ Public Module MOD_Materials
             P3.WallSections(i).ConcMatIndex = ConcIndex
             P3.WallSections(i).FySteel = P3.Steel(SteelIndex).Ft(0)
             For j = 0 To P3.WallSections(i).Diaphragm.GetUpperBound(0)
-                P3.WallSections(i).Diaphragm(j).ConcMatIndex = SteelIndex
-                P3.WallSections(i).Diaphragm(j).Fc = P3.Concrete(SteelIndex).Fc
+                P3.WallSections(i).Diaphragm(j).ConcMatIndex = ConcIndex
+                P3.WallSections(i).Diaphragm(j).Fc = P3.Concrete(ConcIndex).Fc
             Next
         Next
         N = P3.Struts.GetUpperBound(0)
@@ -2583,8 +2584,7 @@ Public Module MOD_Materials
             Try
                 If MyN < ActStage Then
                     ActStage += -1
-                End If
-                If MyN = ActStage Then
+                ElseIf MyN = ActStage Then
                     DeleteStage = True
                 End If
             Catch ex As Exception
@@ -2602,7 +2602,8 @@ Public Module MOD_Materials
         ''' <summary>
         ''' Each index array holds, at every new position, the old index of the material now there.
         ''' Changes are remapped to the new position. A change whose material is gone, or whose type
-        ''' has no map, is removed. The scan restarts after each removal because positions shift.
+        ''' has no map, is removed. The scan runs from the last change down, so a removal does not
+        ''' shift the changes still to visit.
         ''' </summary>
         Public Sub PassMaterialChanges_ToMaterialChanges(ByRef M As List(Of MaterialChange), ByRef MSindex() As Integer, ByRef MCindex() As Integer, _
                                                                                         ByRef MRindex() As Integer, ByRef MUindex() As Integer)
@@ -2611,7 +2612,7 @@ Public Module MOD_Materials
             Dim NN As Integer = -1
             Try
 NewScan:
-                For i = 0 To M.Count - 1
+                For i = M.Count - 1 To 0 Step -1
                     Select Case M(i).MatType
                         Case 0
                             For ii = 0 To MSindex.GetUpperBound(0)
@@ -2643,7 +2644,7 @@ NewScan:
                             Next
                     End Select
                     DeleteChange(M, i)
-                    GoTo NewScan
+                    GoTo StageDone
 StageDone:
                 Next
             Catch ex As Exception
@@ -2735,7 +2736,7 @@ NewScan:
         End Sub
 
         Public Sub ModifyMyUnits(ByRef Utemp As UnitConversion, ByVal DoRound As Boolean)
-            Enew *= Utemp.fc
+            Enew *= Utemp.E
             If DoRound Then Enew = Math.Round(Enew, Utemp.rE)
         End Sub
         ''' <summary>
@@ -2749,7 +2750,7 @@ NewScan:
                 MaterialE = Ebase
                 For i = 0 To M.GetUpperBound(0)
                     If MatT = M(i).MatType And MatN = M(i).MatIndex Then
-                        If M(i).ActStage >= Nmax And M(i).ActStage Then
+                        If M(i).ActStage >= Nmax And M(i).ActStage <= MyN Then
                             MaterialE = M(i).Enew
                             Nmax = M(i).ActStage
                         End If
