@@ -110,10 +110,10 @@ Partial Module Mod_Math
 
         n = X.GetUpperBound(0)
         Dim tmpVAL As Double, tmpVAL1 As Double, tmpVAL2 As Double, tmpVAL3 As Double, tmpVAL4 As Double, tmpVAL5 As Double
+        Dim tmpVAL6 As Double, tmpVAL7 As Double
         ' Any exception, such as a Y array shorter than X, is swallowed. The function then returns
         ' with found and the outputs as they stood.
         Try
-            Dim tmpVAL6 As Double, tmpVAL7 As Double
             ' The scan starts at StartI and writes the matched index back into it. A caller
             ' sweeping increasing Xi1 can reuse it to skip earlier segments, which holds only
             ' while X is ascending.
@@ -153,7 +153,7 @@ Partial Module Mod_Math
                             tmpVAL4 = Y4(i)
                             tmpVAL5 = Y5(i)
                             tmpVAL6 = Y6(i)
-                            tmpVAL6 = Y7(i)
+                            tmpVAL7 = Y7(i)
                             found = True
                             StartI = i
 
@@ -186,6 +186,8 @@ Partial Module Mod_Math
         VAL3 = tmpVAL3
         VAL4 = tmpVAL4
         VAL5 = tmpVAL5
+        VAL6 = tmpVAL6
+        VAL7 = tmpVAL7
 
         Return found
 
