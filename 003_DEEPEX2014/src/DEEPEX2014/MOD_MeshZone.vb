@@ -139,11 +139,14 @@ Public Module MOD_MeshZone
             mpen.DashStyle = Drawing2D.DashStyle.Dash
             mpen.DashStyle = Drawing2D.DashStyle.DashDotDot
             g.DrawPath(mpen, GP)
+            mpen.Dispose()
 
             ' The pick path is rebuilt on every draw, so picking follows the last drawn scale and
             ' offset.
+            If (MyDetect.GRP IsNot Nothing) Then MyDetect.GRP.Dispose()
             MyDetect.GRP = New Drawing2D.GraphicsPath
             MyDetect.GRP.AddPath(GP, False)
+            GP.Dispose()
 
         End Sub
         Public Sub SetMinMaxXY()
@@ -166,7 +169,7 @@ Public Module MOD_MeshZone
         Public Shared Sub WriteXMLlist(ByRef w As System.Xml.XmlWriter, ByRef GENNAME As String, ByRef L As List(Of MeshZone))
             Dim ID As Integer = -1
             w.WriteStartElement(GENNAME)
-            w.WriteStartAttribute("ID", "List")
+            w.WriteAttributeString("ID", "List")
             ' IDs are 0-based and follow list order.
             For Each P In L
                 ID += 1
@@ -192,7 +195,7 @@ Public Module MOD_MeshZone
         Public Sub WriteToXML(ByRef w As System.Xml.XmlWriter, ByRef ID As String)
 
             w.WriteStartElement("MeshZone")
-            w.WriteStartAttribute("ID", ID)
+            w.WriteAttributeString("ID", ID)
 
             w.WriteElementString("Name", Name)
 
