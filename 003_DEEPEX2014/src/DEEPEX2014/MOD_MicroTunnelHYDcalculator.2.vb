@@ -176,7 +176,7 @@ Partial Module MOD_MicroTunnelHYDcalculator
                     Dim myu As Double = Math.Max((ELW - x), 0) * gw * MyI.ConvG
                     Dim s2 As Double = MOD_DeepCalculator.SVE_BASE_BORING(x, ELW, myu, B, True, SL, MyI, gw)
                     Dim mye As Double = SoilModel_ReturnE(ri2, s2, False)
-                    Dim myg As Double = mye / (2 * (1 + ri.v))
+                    Dim myg As Double = mye / (2 * (1 + ri2.v))
                     ' k stays fixed at the stress conditioned at z, while G and soil strength
                     ' change with each scanned elevation.
                     Dim p2 As Double = PmaxFromEquation(ri2, k, MyI, myg, myUndrained, Ro, MOD_RPMAX, u, FracEquation)
@@ -215,7 +215,7 @@ Partial Module MOD_MicroTunnelHYDcalculator
                     Dim myu As Double = Math.Max((ELW - x), 0) * gw * MyI.ConvG
                     Dim s2 As Double = MOD_DeepCalculator.SVE_BASE_BORING(x, ELW, myu, B, True, SL, MyI, gw)
                     MOD_E = SoilModel_ReturnE(ri2, s2, False)
-                    MOD_G = MOD_E / (2 * (1 + ri.v))
+                    MOD_G = MOD_E / (2 * (1 + ri2.v))
                     Gs.Add(MOD_G)
                     Es.Add(MOD_E)
                     FRs.Add(ri2.FR)
@@ -230,7 +230,7 @@ Partial Module MOD_MicroTunnelHYDcalculator
                     res.G = Mod_Math.List_FindAverage(Gs)
                     res.FR = Mod_Math.List_FindAverage(FRs)
                     res.c = Mod_Math.List_FindAverage(cs)
-                    res.RpMax = mypmax
+                    res.pMAX = mypmax
                 End If
                 ' Any StrengthMode other than 0, 1 or 2 goes past this block and returns 0, the
                 ' default for Double.
@@ -356,7 +356,7 @@ Partial Module MOD_MicroTunnelHYDcalculator
                     AdjustSoilForUndrainedState(UndrainedMode, ri2, ri2)
                     Dim s2 As Double = DS.SVE_DS(MyN, x, y, B, True, SL, DS, False, tempUserCode, False, P3.Slabs, P3, 0)
                     MOD_E = SoilModel_ReturnE(ri2, s2, False)
-                    MOD_G = MOD_E / (2 * (1 + ri.v))
+                    MOD_G = MOD_E / (2 * (1 + ri2.v))
                     Dim p2 As Double = PmaxFromEquation(ri2, k, MyI, MOD_G, myUndrained, Ro, MOD_RPMAX, u, FracEquation)
                     If p2 < mypmax Then
                         If Not res Is Nothing Then
@@ -388,7 +388,7 @@ Partial Module MOD_MicroTunnelHYDcalculator
                     Dim s2 As Double = DS.SVE_DS(MyN, x, y, B, True, SL, DS, False, tempUserCode, False, P3.Slabs, P3, 0)
                     MOD_E = SoilModel_ReturnE(ri2, s2, False)
                     Es.Add(MOD_E)
-                    MOD_G = MOD_E / (2 * (1 + ri.v))
+                    MOD_G = MOD_E / (2 * (1 + ri2.v))
                     Gs.Add(MOD_G)
                     FRs.Add(ri2.FR)
                     cs.Add(ri2.c)
@@ -402,7 +402,7 @@ Partial Module MOD_MicroTunnelHYDcalculator
                     res.G = Mod_Math.List_FindAverage(Gs)
                     res.FR = Mod_Math.List_FindAverage(FRs)
                     res.c = Mod_Math.List_FindAverage(cs)
-                    res.RpMax = mypmax
+                    res.pMAX = mypmax
                 End If
                 Return mypmax
             End If
