@@ -101,7 +101,7 @@ Partial Module MOD_MicroTunnelHYDcalculator
                     Dim V2 As Double = DelftEquationPmax2(SL, So, MyI, G, ConvertSoil, Ro, Rpmax, u)
                     ' V3 is pore pressure plus So plus converted cohesion. The largest of the
                     ' three estimates governs.
-                    Dim V3 As Double = u + So + SL.c * MyI.ConvC
+                    Dim V3 As Double = u + So + If(ConvertSoil, SL.c * MyI.ConvC, SL.c)
                     PmaxFromEquation = Math.Max(V1, V2)
                     PmaxFromEquation = Math.Max(PmaxFromEquation, V3)
 
