@@ -261,7 +261,7 @@ Partial Module MOD_MicroTunnelHYDcalculator
             Dim sc1 As Double = ANSI_CombinedCheckSimple(F, ft, MyFbendingStress, Fb)
             Dim sc2 As Double = ANSI_CombinedCheckWithHoopAction(F, MyFbendingStress, ft, FHind, Fc)
             Dim sc3 As Double = Math.Abs(FHind / (0.67 * Fc))
-            Dim sc4 As Double = Math.Abs(ft - ft) / (0.45 * F)
+            Dim sc4 As Double = Math.Abs(ft) / (0.45 * F)
 
             ' The point ratio is the largest of the component checks.
             Dim sc As Double = Math.Max(sc1, sc2)
@@ -291,7 +291,7 @@ Partial Module MOD_MicroTunnelHYDcalculator
             If DT <= DT2cutoff Then
                 Return (0.84 - (1.74 * s.Fy * s.D / (s.E * s.tP))) * s.Fy * MyI.ConvFY
             End If
-            Dim DT3cutoff As Double = 300000
+            Dim DT3cutoff As Double = 300
             If DT <= DT3cutoff Then
                 Return (0.72 - 0.58 * s.Fy * s.D / (s.E * s.tP)) * s.Fy * MyI.ConvFY
             End If
@@ -576,7 +576,7 @@ Partial Module MOD_MicroTunnelHYDcalculator
                 Dim SoInstall As Double = HDPE_OvalityCompensationFactor_So(PT.INST.OvalityTotal_Install)
                 PT.INST.OvalityCompensationFactor_Install = SoInstall
                 'GET THE CRITICAL BUCKLING PRESSURE 
-                Dim PcriticalInstall As Double = HDPE_Critical_Pc(DR, mInstall.E, mat.vShortTerm, SoInstall, Sr, MyI)
+                Dim PcriticalInstall As Double = HDPE_Critical_Pc(DR, Eins, mat.vShortTerm, SoInstall, Sr, MyI)
                 ' The allowable pressure is the critical pressure divided by the installation
                 ' safety factor.
                 Dim PallowableInstall As Double = PcriticalInstall / HDPE_PcFS_Install
@@ -609,7 +609,7 @@ Partial Module MOD_MicroTunnelHYDcalculator
                 Dim SoOperation = HDPE_OvalityCompensationFactor_So(ov_oper + Ovality_bend)
 
                 PT.INST.OvalityTotal_Oper = ov_oper + Ovality_bend
-                Dim PcriticalOper As Double = HDPE_Critical_Pc(DR, mOper.E, mat.vLongTerm, SoOperation, Sr, MyI)
+                Dim PcriticalOper As Double = HDPE_Critical_Pc(DR, Eope, mat.vLongTerm, SoOperation, Sr, MyI)
                 Dim PallowableOper As Double = PcriticalOper / HDPE_PcFS_Operation
                 Dim chk1 As Double = PT.INST.pEXToperational / PallowableOper
                 Dim SCapp As Double = PT.INST.BendingStressOperational
