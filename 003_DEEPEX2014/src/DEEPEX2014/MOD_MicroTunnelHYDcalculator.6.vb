@@ -242,6 +242,7 @@ Partial Module MOD_MicroTunnelHYDcalculator
 
             Dim myU = UtilitySection.ReturnFromTag(P3.UtilitySections, u.UtilitySectionTag)
             Dim pType = eUtilityType.Steel
+            If myU Is Nothing Then Exit Sub
             If myU IsNot Nothing Then EpipeF = myU.BM.E : pType = myU.TYPE
             Select Case pType
                 Case eUtilityType.Steel
