@@ -21,6 +21,7 @@ Partial Module MOD_MicroTunnelHYDcalculator
         Public Sub SetMaxValues()
             Pmax = 0
             UfluidMax = 0
+            uMax = 0
             svMAX = 0
             PullForceMax = 0
             StressMaxOP = 0
@@ -86,7 +87,7 @@ Partial Module MOD_MicroTunnelHYDcalculator
             r(10, I) = "Rpmax"
             r(11, I) = "pMax"
             r(12, I) = "u.fluid"
-            r(13, I) = "u.min"
+            r(13, I) = "pMin"
 
             I += 1 ' row 1 units
             r(0, I) = ("-")
