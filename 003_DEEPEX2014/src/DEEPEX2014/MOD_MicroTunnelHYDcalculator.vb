@@ -261,8 +261,8 @@ Partial Public Module MOD_MicroTunnelHYDcalculator
 
 
         ''' <summary>
-        ''' The new instance starts from the constructor defaults, including the settlement factors.
-        ''' Fields not assigned below keep those defaults.
+        ''' The new instance starts from the constructor defaults. Fields not assigned below keep
+        ''' those defaults.
         ''' </summary>
         Public Function Clone() As MicroTunnelHydraulicFractureCalculator
 
@@ -278,6 +278,10 @@ Partial Public Module MOD_MicroTunnelHYDcalculator
             Clone.FluidDensityFactor = FluidDensityFactor
             Clone.HeadPressure = HeadPressure
             Clone.FS = FS
+            Clone.CalcStep = CalcStep
+            Clone.RPfactorUser = RPfactorUser
+            Clone.SettlementFactorsSoft = CType(SettlementFactorsSoft.Clone(), Double())
+            Clone.SettlementFactorsStiff = CType(SettlementFactorsStiff.Clone(), Double())
             Clone.FracEquation = FracEquation
             Clone.ThrustCalcMode = ThrustCalcMode
             Clone.PointMode = PointMode
