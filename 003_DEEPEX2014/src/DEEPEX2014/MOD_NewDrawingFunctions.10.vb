@@ -429,6 +429,7 @@ HERE:
 
             PTS(0).Y = Y1 - DX : PTS(1).Y = Y2 - DX : PTS(2).Y = Y2 - DY : PTS(3).Y = F_Y1 - DY
             PTS(4).Y = F_Y1 + DY : PTS(5).Y = Y2 + DY : PTS(6).Y = Y2 + DX : PTS(7).Y = Y1 + DX
+            MyPEN.Dispose()
 
             GRP.Reset()
             GRP.AddLines(PTS)
@@ -562,6 +563,7 @@ HERE:
             ' After the extra 2 pixels, both an inactive strut and a thin active one get a band 12
             ' pixels tall.
             half_width_half = half_width / 2 'the half with for the handle
+            MyPEN.Dispose()
             ' The handle sits at the X1 end of the band.
             DP.Handle.X = X1
             DP.Handle.Y = Y1
@@ -670,6 +672,7 @@ HERE:
             Dim half_width As Integer
             half_width = 6
             half_width = Math.Max(half_width, MyDiam * ScaleY * MyI.ConvDX) 'to take into account the section dimetre
+            MyPEN.Dispose()
 
 
             Dim half_width_half As Integer
@@ -792,6 +795,7 @@ HERE:
 
             Dim half_width_half As Integer
             half_width_half = half_width / 2 'the half with for the handle
+            MyPEN.Dispose()
             DP.Handle.X = X1
             DP.Handle.Y = Y1
 
