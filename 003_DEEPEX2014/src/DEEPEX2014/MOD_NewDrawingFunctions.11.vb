@@ -81,6 +81,8 @@ Partial Module MOD_NewDrawingFunctions
             PTS(1).Y = Y1 - 1
             PTS(2).Y = Y1 + MyLine + 2
             PTS(3).Y = Y1 + MyLine + 2
+            MyPen.Dispose()
+            MyBrush.Dispose()
 
             GRP.Reset()
             GRP.AddLines(PTS)
@@ -247,6 +249,8 @@ Partial Module MOD_NewDrawingFunctions
             End If
             DP.Handle.X = X1
             DP.Handle.Y = Y1
+            MyPen.Dispose()
+            MyBrush.Dispose()
 
             ' PTS(0) and PTS(3) are at the top end and PTS(1) and PTS(2) at the far end. This
             ' order traces the quadrilateral without crossing itself.
@@ -330,6 +334,8 @@ Partial Module MOD_NewDrawingFunctions
             End If
             DP.Handle.X = X1
             DP.Handle.Y = Y1
+            MyPen.Dispose()
+            MyBrush.Dispose()
 
 
             ReDim PTS(3)
@@ -437,6 +443,8 @@ Partial Module MOD_NewDrawingFunctions
             PTS(7).Y = PTS(2).Y + MyLen + 4
             PTS(8).Y = PTS(5).Y
             PTS(9).Y = PTS(5).Y
+            MyPen.Dispose()
+            MyBrush.Dispose()
 
             GRP.Reset()
             GRP.AddLines(PTS)
@@ -553,6 +561,8 @@ Partial Module MOD_NewDrawingFunctions
 
             PTS(3).X = CInt(X1 - (XspringCos) * Math.Sin(Ztemp) - XSin0 / 2 * Math.Cos(Ztemp))
             PTS(3).Y = CInt(Y1 + XspringCos * Math.Cos(Ztemp) - XSin0 / 2 * Math.Sin(Ztemp))
+            MyPen.Dispose()
+            MyBrush.Dispose()
 
             GRP.Reset()
             GRP.AddLines(PTS)
@@ -603,6 +613,7 @@ Partial Module MOD_NewDrawingFunctions
             MyWidth = MyPen.Width / 2 + 2
             MyPen.Width = 2
             MyPen.Color = Color.DimGray
+            MyPen.Dispose()
 
             ReDim PTS(7)
 
@@ -682,6 +693,7 @@ Partial Module MOD_NewDrawingFunctions
             MyWidth = MyPen.Width / 2 + 2
             MyPen.Width = 2
             MyPen.Color = Color.DimGray
+            MyPen.Dispose()
 
             ReDim PTS(7)
 
@@ -784,6 +796,7 @@ Partial Module MOD_NewDrawingFunctions
             Rimer = Math.Max(Rimer, 0 * MyI.ConvDX * FactorX)
             MyWidth = 2
             MyWidth = Math.Max(MyWidth, 0 * MyI.ConvDX * FactorX)
+            MyPen.Dispose()
 
             ReDim PTS(7)
             ' In this method XSin0 and YSin0 come from MyWidth and mark the 2 px free length.
