@@ -214,6 +214,7 @@ Partial Module MOD_NewDrawingFunctions
 
             Catch ex As Exception
             End Try
+            myfont.Dispose()
 
         End Sub
 
@@ -588,6 +589,8 @@ ByVal SCLLOAD As Double, ByRef Xo As Integer, ByRef Yo As Integer, ByRef DP As D
             ' Offset 0 puts the tip on the load point itself. The tick is 8 px wide, so its
             ' half-width delta is 4 px.
             GenerateFromLeader(g, Xload, Yload, MyliNEload * SCLLOAD2, THETA1, DSF, 0, CStr(MyliNEload), DP)
+            PN.Dispose()
+            AR.Dispose()
 
         End Sub
 
