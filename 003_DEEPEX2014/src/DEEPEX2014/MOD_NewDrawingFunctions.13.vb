@@ -119,6 +119,9 @@ Partial Module MOD_NewDrawingFunctions
                 GRP.AddLines(PTS)
                 GRP.CloseFigure()
             Catch ex As Exception
+            Finally
+                f1.Dispose()
+                SolidBrush1.Dispose()
             End Try
         End Sub
         ''' <summary>
@@ -414,7 +417,7 @@ Partial Module MOD_NewDrawingFunctions
                 End If
                 DP.ActualX = myWL.X + myWL.W()
                 If UseCustomXLIMs = True Then
-                    X0i = CInt(Xo + (XcL1 - X00) * Mul * SCLx)
+                    X0i = CInt(Xo + (myWL.X + myWL.W() - X00) * Mul * SCLx)
                     X1i = CInt(Xo + (XcR1 - X00) * Mul * SCLx)
                     DP.ActualX = XcR1
                 End If
@@ -439,6 +442,8 @@ Partial Module MOD_NewDrawingFunctions
             GRP.Reset()
             GRP.AddLines(PTS)
             GRP.CloseFigure()
+            MyPenWT.Dispose()
+            MySBWL.Dispose()
         End Sub
         ''' <summary>
         ''' Adds the water-level marker to the click outline: a triangle above the line and a small
@@ -472,6 +477,8 @@ Partial Module MOD_NewDrawingFunctions
             PTS(7).Y = MyY + 1
             PTS(8).Y = MyY + 7
             PTS(9).Y = MyY + 1
+            PEN1.Dispose()
+            BR1.Dispose()
         End Sub
         Public Sub GenerateFromGroundWaterSurface(ByRef g As Graphics, MyWT As GroundWaterStageData, MyStage As Integer,
                                                   ByRef MyG As GraphSetting, ByRef MyI As ProjectInformation, ByRef Xo As Integer, ByRef Yo As Integer,
@@ -510,7 +517,11 @@ Partial Module MOD_NewDrawingFunctions
             Dim Xtol As Double = 15             '(2) X tolerance when using graphic units
             ' The tolerance is 15 in graphic units and 5 in any other unit system.
             If MyI.UnitSystem > unit_system.Graphic Then Xtol = 5
-            If F.IsWithinZone(Xwall, Ywall, THETAdeg, Xtol, Xtol) = False Then Exit Sub
+            If F.IsWithinZone(Xwall, Ywall, THETAdeg, Xtol, Xtol) = False Then
+                MyPen.Dispose()
+                myFont1.Dispose()
+                Exit Sub
+            End If
 
             If DRAW_NAME = True Then
                 ' Measurement failures are swallowed, leaving that text empty or LEN_LOAD at its
@@ -615,6 +626,8 @@ Partial Module MOD_NewDrawingFunctions
             End If
             GRP.AddLines(PTS)
             GRP.CloseFigure()
+            MyPen.Dispose()
+            myFont1.Dispose()
 
         End Sub
     End Class

@@ -151,6 +151,8 @@ Partial Module MOD_NewDrawingFunctions
         Catch ex As Exception
 
         End Try
+        FR.Dispose()
+        sb.Dispose()
     End Sub
     ''' <summary>
     ''' Draws a segment between two data values, with its start near (5,5) in the sprite, and builds
@@ -249,6 +251,8 @@ Partial Module MOD_NewDrawingFunctions
         Catch ex As Exception
 
         End Try
+        FR.Dispose()
+        sb.Dispose()
     End Sub
     ''' <summary>
     ''' Draws a boring log as a column of soil layers with centred names and optional strength
@@ -406,6 +410,11 @@ Partial Module MOD_NewDrawingFunctions
             End If
         Next
         Generate_DetectionPathDrawCoordinates(DP, MyG, StartPixelX, StartPixelY)
+        P.Dispose()
+        MyFont.Dispose()
+        MyFont1.Dispose()
+        sb.Dispose()
+        sb1.Dispose()
     End Sub
     ''' <summary>
     ''' Draws the water level as a horizontal line with a triangle mark, on the retained side or,
@@ -507,6 +516,8 @@ Partial Module MOD_NewDrawingFunctions
             End If
         End If
         Generate_DetectionPathDrawCoordinates(DP, MyG, StartPixelX, StartPixelY)
+        P.Dispose()
+        sb.Dispose()
     End Sub
     ''' <summary>
     ''' Draws the triangle and three shortening dash lines centred at (MyX, MyY).
@@ -563,6 +574,8 @@ Partial Module MOD_NewDrawingFunctions
         DP.Y(7) = MyY + 1
         DP.Y(8) = y1 + 3
         DP.Y(9) = MyY + 1
+        P.Dispose()
+        sb.Dispose()
     End Sub
     ''' <summary>
     ''' Draws a footing as a column of length L*SCLy on top of a pad, for stage MyN, with optional
@@ -700,6 +713,10 @@ Partial Module MOD_NewDrawingFunctions
             DP.Y(11) = DP.Y(8)
         End If
         Generate_DetectionPathDrawCoordinates(DP, MyG, StartPixelX, StartPixelY)
+        P.Dispose()
+        MyFont.Dispose()
+        sb.Dispose()
+        sbText.Dispose()
     End Sub
 
 
