@@ -130,6 +130,10 @@ Partial Module MOD_NewDrawingFunctions
 
                 Catch ex As Exception
                     MyStr = MyStr
+                Finally
+                    brush1.Dispose()
+                    font1.Dispose()
+                    MyDSSETTINGS.MyPen.Dispose()
                 End Try
             ElseIf P.iDIR = 2 Then
 
@@ -204,6 +208,9 @@ Partial Module MOD_NewDrawingFunctions
             End If
 
             DP.GRP.CloseFigure()
+            brush1.Dispose()
+            font1.Dispose()
+            MyDSSETTINGS.MyPen.Dispose()
 
         End Sub
 
@@ -264,6 +271,9 @@ Partial Module MOD_NewDrawingFunctions
             GenerateFromLeaderAngle(DP.GRP, xa, za, 0, -(Math.PI / 4), 2, 10, 20, MyStr, FF)
 
             DP.GRP.CloseFigure()
+            brush1.Dispose()
+            font1.Dispose()
+            MyDSSETTINGS.MyPen.Dispose()
 
         End Sub
 
@@ -292,7 +302,7 @@ Partial Module MOD_NewDrawingFunctions
             TICKX = (MyTick / 2)
 
             ' RE-DEFINE TERMINATION POINTS
-            TICKX = TICKX * (THETA2 - THETA1) / Math.Abs(THETA2 - THETA1)
+            If THETA2 <> THETA1 Then TICKX = TICKX * (THETA2 - THETA1) / Math.Abs(THETA2 - THETA1)
 
             Dim x1, y1, x2, y2 As Double
 
@@ -316,6 +326,7 @@ Partial Module MOD_NewDrawingFunctions
                 MyPen.Width = MyThickness
                 MyPen.Color = MyColor
                 MyPen.DashStyle = System.Drawing.Drawing2D.DashStyle.Solid
+                MyPen.Dispose()
 
                 Dim x1a, y1a, x1b, x1c, y1b, y1c, x1d, y1d As Double
 
@@ -356,9 +367,9 @@ Partial Module MOD_NewDrawingFunctions
                 y2d = y2c - TICKX * Math.Cos(THETA2)
 
                 ' Scl takes the sign of the span so the loop walks from THETA1 toward THETA2
-                ' either way. The span must be nonzero, because THETA1 = THETA2 makes this 0/0,
-                ' which is NaN rather than an exception.
-                Scl = Scl * (THETA2 - THETA1) / Math.Abs(THETA2 - THETA1)
+                ' either way. When THETA1 = THETA2 the sign is left positive, because the ratio
+                ' would be 0/0, which is NaN rather than an exception.
+                If THETA2 <> THETA1 Then Scl = Scl * (THETA2 - THETA1) / Math.Abs(THETA2 - THETA1)
 
                 For THETA = THETA1 To THETA2 - Scl Step Scl
 
