@@ -363,6 +363,7 @@ Partial Module MOD_NewDrawingFunctions
                     yt1 = Yo + (MyG.Ymax - MyS.Slices(i).ZT1) * MyG.ScaleY
 
                     'scendo dalla sinistra
+                    If MyS.Slices(i).DetectPath.GRP IsNot Nothing Then MyS.Slices(i).DetectPath.GRP.Dispose()
                     MyS.Slices(i).DetectPath.GRP = New System.Drawing.Drawing2D.GraphicsPath
                     MyS.Slices(i).DetectPath.GRP.Reset()
 
@@ -659,6 +660,8 @@ Partial Module MOD_NewDrawingFunctions
             ' Widen with a 3 px pen turns the thin dimension geometry into a filled outline, so a
             ' click near the line hits it. The pen colour plays no part.
             SL.DetectPathR.GRP.Widen(ModDS)
+            ModDS.Dispose()
+            phisicalpen.Dispose()
             SL.DetectPathR.GRP.CloseFigure()
         End Sub
 
@@ -695,6 +698,7 @@ Partial Module MOD_NewDrawingFunctions
 
             Dim ModDS As New Pen(Color.LightBlue, 3)
             SL.DetectPath_AutoL.GRP.Widen(ModDS)
+            ModDS.Dispose()
             SL.DetectPath_AutoL.GRP.CloseFigure()
         End Sub
 
@@ -728,6 +732,7 @@ Partial Module MOD_NewDrawingFunctions
 
             Dim ModDS As New Pen(Color.LightBlue, 3)
             SL.DetectPath_AutoR.GRP.Widen(ModDS)
+            ModDS.Dispose()
             SL.DetectPath_AutoR.GRP.CloseFigure()
         End Sub
 
