@@ -170,7 +170,6 @@ Partial Module MOD_NewDrawingFunctions
                                 W.DetectPath.GRP.AddPath(PathToAdd, True)
 
                             Else
-                                WLS(MyTB).BM.Type = 0
                                 For N1 = 0 To nbeams - 1
                                     MyI1 = Xo + (MyXn(N1) - MyG.Xmin) * MyG.ScaleX
                                     MyI2 = zo + (MyG.Ymax - MyZn(N1)) * MyG.ScaleY
@@ -228,7 +227,7 @@ Partial Module MOD_NewDrawingFunctions
 
             Dim ScaleXreal As Double = MyG.ScaleX * MyI.ConvDX
             If WP.UseHydraulicWalers Then
-                nbeams = P3.HydraulicWalers(WP.SectionIndex).nBeams
+                nbeams = 1
                 DiameterBeam = P3.HydraulicWalers(WP.SectionIndex).MainSection.bf
                 DiameterCc = P3.HydraulicWalers(WP.SectionIndex).Cclear
                 If P3.HydraulicWalers(WP.SectionIndex).UseMultipleBeams Then
@@ -413,13 +412,14 @@ Partial Module MOD_NewDrawingFunctions
         End Sub
 
         Public Sub Draw(ByRef g As Graphics, MyColor As System.Drawing.Color)
-            Dim PL = New Pen(MyColor)
+            Using PL As New Pen(MyColor)
 
             ' GRP must not be Nothing when this is called.
             PL.Width = 2
 
 
             g.DrawPath(PL, GRP)
+            End Using
         End Sub
 
         Public Sub GeneratePathsStagesDS(ByRef g As Graphics, ByRef DS As MOD_DesignSectionClass.DesignSection, ByRef MyN As Integer, ByRef MyG As GraphSetting, Xo As Integer, zo As Integer)
@@ -551,6 +551,7 @@ Partial Module MOD_NewDrawingFunctions
             GRP.Reset()
             GRP.AddLines(PTS)
             GRP.CloseFigure()
+            PenToDraw.Dispose()
 
         End Sub
 #End Region
