@@ -40,6 +40,7 @@ Partial Module MOD_NewDrawingFunctions
             'this is used to draw the pile path in and out of the sections...
             Dim i As Integer
             Dim Pn As New System.Drawing.Pen(Color.DimGray)
+            Pn.Dispose()
             Dim Sx As Double = MyG.ScaleX
             Dim Sy As Double = MyG.ScaleY
             Dim NP As Single  'number of points
@@ -86,13 +87,13 @@ Partial Module MOD_NewDrawingFunctions
                     'THIS IS THE BELLED CAISSON
                     'TANGENTIAL INCLINED COORDINATES
                     '2nd INWARD
-                    TMPX_1(2 * (i - 1) + 2) = (PointX + (MySP.Li(i - 1).Lf - MySP.BelledHeight) * Sx * Math.Cos(ANG * Math.PI / 180) * CosAnglePlan + RadiusOfSection * Sx * Math.Sin(ANG * Math.PI / 180))
+                    TMPX_1(2 * (i - 1) + 2) = (PointX + (MySP.Li(i - 1).Lf - MySP.BelledHeight) * Sx * Math.Cos(ANG * Math.PI / 180) * CosAnglePlan - RadiusOfSection * Sx * Math.Sin(ANG * Math.PI / 180))
                     TMPY_1(2 * (i - 1) + 2) = (PointY + (MySP.Li(i - 1).Lf - MySP.BelledHeight) * Sy * Math.Sin(ANG * Math.PI / 180) - RadiusOfSection * Sx * Math.Cos(ANG * Math.PI / 180) * CosAnglePlan)
                     '3rd inward
-                    TMPX_1(2 * (i - 1) + 3) = (PointX + (MySP.Li(i - 1).Lf - MySP.BelledTbase) * Sx * Math.Cos(ANG * Math.PI / 180) * CosAnglePlan + MySP.BelledDiam / 2 * Sx * Math.Sin(ANG * Math.PI / 180))
+                    TMPX_1(2 * (i - 1) + 3) = (PointX + (MySP.Li(i - 1).Lf - MySP.BelledTbase) * Sx * Math.Cos(ANG * Math.PI / 180) * CosAnglePlan - MySP.BelledDiam / 2 * Sx * Math.Sin(ANG * Math.PI / 180))
                     TMPY_1(2 * (i - 1) + 3) = (PointY + (MySP.Li(i - 1).Lf - MySP.BelledTbase) * Sy * Math.Sin(ANG * Math.PI / 180) - MySP.BelledDiam / 2 * Sx * Math.Cos(ANG * Math.PI / 180) * CosAnglePlan)
                     '4th outward
-                    TMPX_1(2 * (i - 1) + 4) = (PointX + MySP.Li(i - 1).Lf * Sx * Math.Cos(ANG * Math.PI / 180) * CosAnglePlan + MySP.BelledDiam / 2 * Sx * Math.Sin(ANG * Math.PI / 180))
+                    TMPX_1(2 * (i - 1) + 4) = (PointX + MySP.Li(i - 1).Lf * Sx * Math.Cos(ANG * Math.PI / 180) * CosAnglePlan - MySP.BelledDiam / 2 * Sx * Math.Sin(ANG * Math.PI / 180))
                     TMPY_1(2 * (i - 1) + 4) = (PointY + MySP.Li(i - 1).Lf * Sy * Math.Sin(ANG * Math.PI / 180) - MySP.BelledDiam / 2 * Sx * Math.Cos(ANG * Math.PI / 180) * CosAnglePlan)
                 Else
                     'right tangent
@@ -116,14 +117,14 @@ Partial Module MOD_NewDrawingFunctions
                 If i = MySP.Li.Count And MySP.UseBelledCaisson Then
                     'THIS IS THE BELLED CAISSON
                     '2st INWARD
-                    TMPX_2(2 * (i - 1) + 2) = (PointX + (MySP.Li(i - 1).Lf - MySP.BelledHeight) * Sx * Math.Cos(ANG * Math.PI / 180) * CosAnglePlan - RadiusOfSection * Sx * Math.Sin(ANG * Math.PI / 180))
-                    TMPY_2(2 * (i - 1) + 2) = (PointY + (MySP.Li(i - 1).Lf - MySP.BelledHeight) * Sy * Math.Sin(ANG * Math.PI / 180) + RadiusOfSection * Sx * Math.Cos(ANG * Math.PI / 180) * CosAnglePlan)
+                    TMPX_2(2 * (i - 1) + 2) = (PointX + (MySP.Li(i - 1).Lf - MySP.BelledHeight) * Sx * Math.Cos(ANG * Math.PI / 180) * CosAnglePlan + RadiusOfSection * Sx * Math.Sin(ANG * Math.PI / 180))
+                    TMPY_2(2 * (i - 1) + 2) = (PointY + (MySP.Li(i - 1).Lf - MySP.BelledHeight) * Sy * Math.Sin(ANG * Math.PI / 180) - RadiusOfSection * Sx * Math.Cos(ANG * Math.PI / 180) * CosAnglePlan)
                     '3rd inward
-                    TMPX_2(2 * (i - 1) + 3) = (PointX + (MySP.Li(i - 1).Lf - MySP.BelledTbase) * Sx * Math.Cos(ANG * Math.PI / 180) * CosAnglePlan - MySP.BelledDiam / 2 * Sx * Math.Sin(ANG * Math.PI / 180))
-                    TMPY_2(2 * (i - 1) + 3) = (PointY + (MySP.Li(i - 1).Lf - MySP.BelledTbase) * Sy * Math.Sin(ANG * Math.PI / 180) + MySP.BelledDiam / 2 * Sx * Math.Cos(ANG * Math.PI / 180) * CosAnglePlan)
+                    TMPX_2(2 * (i - 1) + 3) = (PointX + (MySP.Li(i - 1).Lf - MySP.BelledTbase) * Sx * Math.Cos(ANG * Math.PI / 180) * CosAnglePlan + MySP.BelledDiam / 2 * Sx * Math.Sin(ANG * Math.PI / 180))
+                    TMPY_2(2 * (i - 1) + 3) = (PointY + (MySP.Li(i - 1).Lf - MySP.BelledTbase) * Sy * Math.Sin(ANG * Math.PI / 180) - MySP.BelledDiam / 2 * Sx * Math.Cos(ANG * Math.PI / 180) * CosAnglePlan)
                     '4tho outward
-                    TMPX_2(2 * (i - 1) + 4) = (PointX + MySP.Li(i - 1).Lf * Sx * Math.Cos(ANG * Math.PI / 180) * CosAnglePlan - MySP.BelledDiam / 2 * Sx * Math.Sin(ANG * Math.PI / 180))
-                    TMPY_2(2 * (i - 1) + 4) = (PointY + MySP.Li(i - 1).Lf * Sy * Math.Sin(ANG * Math.PI / 180) + MySP.BelledDiam / 2 * Sx * Math.Cos(ANG * Math.PI / 180) * CosAnglePlan)
+                    TMPX_2(2 * (i - 1) + 4) = (PointX + MySP.Li(i - 1).Lf * Sx * Math.Cos(ANG * Math.PI / 180) * CosAnglePlan + MySP.BelledDiam / 2 * Sx * Math.Sin(ANG * Math.PI / 180))
+                    TMPY_2(2 * (i - 1) + 4) = (PointY + MySP.Li(i - 1).Lf * Sy * Math.Sin(ANG * Math.PI / 180) - MySP.BelledDiam / 2 * Sx * Math.Cos(ANG * Math.PI / 180) * CosAnglePlan)
                 Else
                     'left tangent
                     TMPX_2(2 * (i - 1) + 2) = (PointX + MySP.Li(i - 1).Lf * Sx * Math.Cos(ANG * Math.PI / 180) * CosAnglePlan + RadiusOfSection * Sx * Math.Sin(ANG * Math.PI / 180))
