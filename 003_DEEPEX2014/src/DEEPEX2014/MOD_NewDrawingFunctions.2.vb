@@ -22,6 +22,7 @@ Partial Module MOD_NewDrawingFunctions
         ' and slot i + 1 is the right path of stage i. With 3 stages that gives 4 slots: 0 = stage
         ' 0 left, 1 = stage 0 right, 2 = stage 1 right, 3 = stage 2 right.
         Dim OldValues As Boolean() = New Boolean(MaxIndex + 1) {}
+        Dim OldValuesL As Boolean() = New Boolean(MaxIndex) {}
 
         Dim Rnum As Integer
 
@@ -51,6 +52,7 @@ Partial Module MOD_NewDrawingFunctions
                     ' skipped both when clearing and when testing.
                     If (MySP(Counter).Water.DetectPathL Is Nothing) Then Continue For
 
+                    OldValuesL(Counter) = MySP(Counter).Water.DetectPathL.IsSelected
                     MySP(Counter).Water.DetectPathL.IsSelected = False
                 Next
             End If
@@ -99,8 +101,9 @@ Partial Module MOD_NewDrawingFunctions
                 End Try
 
             Else
+                Dim OldCustom As Boolean
                 Try
-                    OldValues(0) = MySP(0).S(MyN).Water.CustomSurface.DetectPath.IsSelected
+                    OldCustom = MySP(0).S(MyN).Water.CustomSurface.DetectPath.IsSelected
                     MySP(0).S(MyN).Water.CustomSurface.DetectPath.IsSelected = False
                 Catch ex As Exception
 
@@ -112,6 +115,7 @@ Partial Module MOD_NewDrawingFunctions
                 Else
 
                 End If
+                If OldCustom <> MySP(0).S(MyN).Water.CustomSurface.DetectPath.IsSelected Then ChangeHasOccured = True
             End If
 
 
@@ -125,7 +129,7 @@ Partial Module MOD_NewDrawingFunctions
 
                     If Rnum > 0 Then
                         For i = 1 To MaxIndex
-                            If OldValues(i + 1) <> MySP(i).Water.DetectPathR.IsSelected Then
+                            If OldValues(i + 1) <> MySP(i).Water.DetectPathR.IsSelected OrElse (MySP(i).Water.DetectPathL IsNot Nothing AndAlso OldValuesL(i) <> MySP(i).Water.DetectPathL.IsSelected) Then
                                 ChangeHasOccured = True
                                 Exit For
                             End If
@@ -736,9 +740,9 @@ Partial Module MOD_NewDrawingFunctions
 
             For i = 0 To MaxIndex
 
-                If MySP(0).DetectPath Is Nothing Then MySP(0).DetectPath = New MOD_NewDrawingFunctions.DetectionPath(0, 0, 0, 0)
+                If MySP(i).DetectPath Is Nothing Then MySP(i).DetectPath = New MOD_NewDrawingFunctions.DetectionPath(0, 0, 0, 0)
 
-                OldValues(i) = MySP(0).DetectPath.IsSelected
+                OldValues(i) = MySP(i).DetectPath.IsSelected
 
                 MySP(i).DetectPath.IsSelected = False
 
@@ -768,12 +772,14 @@ Partial Module MOD_NewDrawingFunctions
 
             Next i
 
-            If Not OldValues(0) = MySP(0).DetectPath.IsSelected Then
-                ChangeHasOccured = True
-            Else
+            For i = 0 To MaxIndex
+                If Not OldValues(i) = MySP(i).DetectPath.IsSelected Then
+                    ChangeHasOccured = True
+                Else
 
-                'IT STILL MIGHT HAVE ONLY CHANGED THE COUNT OF IDENTICAL SELECTED ITEMS
-            End If
+                    'IT STILL MIGHT HAVE ONLY CHANGED THE COUNT OF IDENTICAL SELECTED ITEMS
+                End If
+            Next i
 
         Catch ex As Exception
 
