@@ -182,7 +182,10 @@ Partial Module MOD_NewDrawingFunctions
             Tex1 = (fixXo + TrL) / 2 - StrPrestress.Length * 5
             Tey1 = (FixYo + TrH) / 2 - 6
             g.DrawString(StrPrestress, MyFont, MyBrushB, Tex1, Tey1)
+            MyFont.Dispose()
         End If
+        MyPen.Dispose()
+        MyBrushB.Dispose()
 
         Generate_DetectionPathDrawCoordinates(DP, MyG, StartPixelX, StartPixelY)
 
@@ -315,15 +318,16 @@ Partial Module MOD_NewDrawingFunctions
 
                 Dim j As Integer
                 ' j is an Integer, so the step is rounded to whole pixels. The step is held at 1
-                ' or more, so a zero unbraced length cannot stop the loop from advancing. Ticks
+                ' or more in size, signed toward the far end, so a zero unbraced length cannot
+                ' stop the loop from advancing. Ticks
                 ' fall every LuV and circles every LuH; for example, LuV 2 at ScaleX 15 puts a
                 ' tick every 30 pixels.
-                For j = WF To ActLX Step Math.Max(x1, 1)
+                For j = WF To ActLX Step If(ActLX > WF, Math.Max(x1, 1), Math.Min(x1, -1))
                     g.DrawLine(MyPen, j, y1, j, y2)
                     g.DrawLine(MyPen, j, y3, j, y4)
                 Next
 
-                For j = WF To ActLX Step Math.Max(x2, 1)
+                For j = WF To ActLX Step If(ActLX > WF, Math.Max(x2, 1), Math.Min(x2, -1))
                     g.DrawEllipse(MyPen, j - 2, HF - 2, 4, 4)
                 Next
             End If
@@ -345,7 +349,10 @@ Partial Module MOD_NewDrawingFunctions
             ' line.
             Tey = (HF + CROSSLOCATIONY) / 2 - 12
             g.DrawString(StrStage, MyFont, MyBrushB, Tex, Tey)
+            MyFont.Dispose()
         End If
+        MyPen.Dispose()
+        MyBrushB.Dispose()
 
         Generate_DetectionPathDrawCoordinates(DP, MyG, StartPixelX, StartPixelY)
 
@@ -508,6 +515,9 @@ Partial Module MOD_NewDrawingFunctions
 
         MyPen.Width = 2
         MyPen.Color = Drawing.Color.DimGray
+        gP.Dispose()
+        MyPen.Dispose()
+        MyBrush.Dispose()
 
         Generate_DetectionPathDrawCoordinates(DP, MyG, StartPixelX, StartPixelY)
 
@@ -664,7 +674,11 @@ Partial Module MOD_NewDrawingFunctions
             x3 = (HandleX + x1) / 2 - StrStage.Length * 5
             CrossY1 = (CrossY2 + CrossY3) / 2 - 6
             g.DrawString(StrStage, MyFont, MyBrushB, x3, CrossY1)
+            MyFont.Dispose()
         End If
+        gP.Dispose()
+        MyPen.Dispose()
+        MyBrushB.Dispose()
 
         Generate_DetectionPathDrawCoordinates(DP, MyG, StartPixelX, StartPixelY)
 
@@ -759,6 +773,8 @@ Partial Module MOD_NewDrawingFunctions
         End If
         g.FillEllipse(MyBrush, x1, y1, D, D)
         g.DrawEllipse(MyPen, x1, y1, D, D)
+        MyPen.Dispose()
+        MyBrush.Dispose()
 
         Generate_DetectionPathDrawCoordinates(DP, MyG, StartPixelX, StartPixelY)
 
