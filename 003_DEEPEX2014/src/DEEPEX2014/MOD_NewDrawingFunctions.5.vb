@@ -127,8 +127,13 @@ Partial Module MOD_NewDrawingFunctions
 
             MyBrush.Color = Color.Black
             g.DrawString(MyText, F, MyBrush, MyTextX, MyTextY)
+            F.Dispose()
 
         End If
+
+        rec.Dispose()
+        PathPen.Dispose()
+        MyBrush.Dispose()
 
         Generate_DetectionPathDrawCoordinates(DP, MyG, StartPixelX, StartPixelY)
 
@@ -231,6 +236,9 @@ Partial Module MOD_NewDrawingFunctions
                 xo = x1 : yo = y1
             Next i
         End If
+
+        PathPen.Dispose()
+        MyBrush.Dispose()
 
     End Sub
 
@@ -562,6 +570,9 @@ Partial Module MOD_NewDrawingFunctions
             Generate_DetectionPathDrawCoordinates(DP, MyG, StartPixelX, StartPixelY)
 
         End If
+
+        PathPen.Dispose()
+        MyBrush.Dispose()
 
     End Sub
 
