@@ -73,8 +73,8 @@ Partial Module MOD_NewDrawingFunctions
 
             L = ST(MyStage).SurfaceL.GetUpperBound(0)
             n = 1
-            Y1(n) = x
-            Z1(n) = y
+            Y1(n) = MySU.x(1)
+            Z1(n) = MySU.z(1, MyStage)
             Qz1(n) = MySU.Qz(1, MyStage)
             Qx1(n) = MySU.Qx(1, MyStage)
 
@@ -224,6 +224,8 @@ Partial Module MOD_NewDrawingFunctions
 
         ' Called last, once the outline, handle and actual location are set.
         Call Generate_DetectionPathDrawCoordinates(DP, MyG, StartPixelX, StartPixelY)
+        PP.Dispose()
+        sb.Dispose()
 
     End Sub
 
@@ -313,6 +315,8 @@ Partial Module MOD_NewDrawingFunctions
         Call MODgraphs.DrawMark(g, PixelX, PixelY, SD)
 
         Call Generate_DetectionPathDrawCoordinates(DP, MyG, StartPixelX, StartPixelY)
+        PP.Dispose()
+        sb.Dispose()
 
     End Sub
 
@@ -456,6 +460,7 @@ Partial Module MOD_NewDrawingFunctions
             ' Reused as the label box width: text width plus 2 px.
             MyLeaderX = myBounds.ToPointF.X + 2
             g.DrawString(MyText, MyFont, myLinGrBrush, New RectangleF(myMidpointX, myMidpointY, MyLeaderX, MyLeaderY))
+            myLinGrBrush.Dispose()
 
             '*******************************************
 
@@ -514,6 +519,7 @@ Partial Module MOD_NewDrawingFunctions
         Catch ex As Exception
 
         End Try
+        MyFont.Dispose()
 
 
     End Sub
