@@ -786,6 +786,10 @@ Partial Module MOD_NewDrawingFunctions
         ' are not changed in this routine before being passed on.
         Generate_DetectionPathDrawCoordinates(DP, MyG, StartPixelX, StartPixelY)
 
+        GP.Dispose()
+        PB1.Dispose()
+        PN.Dispose()
+
     End Sub
 
 End Module
