@@ -674,6 +674,9 @@ Partial Module MOD_NewDrawingFunctions
     ' The rectangle set at the start is handed on with the start pixel position, after all fills
     ' are done.
     Generate_DetectionPathDrawCoordinates(DP, MyG, StartPixelX, StartPixelY)
+    Br.Dispose()
+    PEn.Dispose()
+    PATH.Dispose()
   End Sub
 
 
