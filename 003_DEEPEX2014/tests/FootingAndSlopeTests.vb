@@ -228,4 +228,75 @@ Public Class FootingAndSlopeTests
         Assert.Equal(0.0, P.X, 9)
         Assert.Equal(5.0, P.Y, 9)
     End Sub
+    <Fact>
+    Public Sub TurnedFootingCrossedByAWallLineIsWithinItsZone()
+        ' Footing 4 x 1 at the origin turned 90 deg: corners (+-0.5, +-2). The wall line y = 1.8
+        ' with a strip of +-0.1 holds no corner but crosses the outline.
+        Dim F As New MOD_Footings.Footing(False)
+        F.Bx = 4 : F.By = 1 : F.THETA = 90 : F.z = {0.0}
+        Assert.True(F.IsWithinZone(0.0, 1.8, 0.0, 0.1, 0.1))
+    End Sub
+
+    <Fact>
+    Public Sub BuriedPointLoadStressScalesWithTheInverseSquareOfSize()
+        ' Mindlin's vertical stress under a point load: every term goes as 1/length^2, so doubling
+        ' the load depth and the point's offset and depth quarters the stress.
+        Dim s1 As Double = MOD_Footings.Point_Load_Mindlin_Sz_3D(100.0, 0.0, 0.0, 0.0, -1.0, 1.0, 0.0, -3.0, 0.3, 0.0)
+        Dim s2 As Double = MOD_Footings.Point_Load_Mindlin_Sz_3D(100.0, 0.0, 0.0, 0.0, -2.0, 2.0, 0.0, -6.0, 0.3, 0.0)
+        Assert.NotEqual(0.0, s1)
+        Assert.Equal(s1 / 4, s2, 9)
+    End Sub
+
+    <Fact>
+    Public Sub FootingUnitChangeConvertsItsAreaLoadOnce()
+        ' A pressure factor of 2 takes an area load of 10 to 20.
+        Dim F As New MOD_Footings.Footing(False)
+        F.IsActive = {True} : F.z = {0.0} : F.P = {0.0} : F.Mx = {0.0} : F.Myy = {0.0} : F.Vx = {0.0} : F.Vy = {0.0}
+        Dim A As New MOD_AreaLoad.AreaLoad
+        A.Load(0).q = 10
+        F.MyAreaLoads.Add(A)
+        Dim U As New ModMain.UnitConversion
+        U.L = 1 : U.F = 1 : U.M = 1 : U.S = 2
+        F.modifyunits(U, False)
+        Assert.Equal(20.0, A.Load(0).q, 9)
+    End Sub
+
+    <Fact>
+    Public Sub LineThroughTwoFootingCornersMeetsItTwice()
+        ' Square 2 x 2 at the origin, line at 45 deg through it: the corners (-1, -1) and (1, 1),
+        ' the second found on both edges that meet there.
+        Dim F As New MOD_Footings.Footing(False)
+        F.Shape = ShapeEnum.Rectilinear : F.Bx = 2 : F.By = 2
+        Dim L As List(Of MOD_RC_Slab.Node3D) = F.ReturnListOfInterectionsAlongLinePath(New NODE, Math.PI / 4)
+        Assert.Equal(2, L.Count)
+    End Sub
+
+    <Fact>
+    Public Sub SideViewCutThroughAFootingCornerBuildsItsPath()
+        ' Square 2 x 2 turned 45 deg, cut at the height of its top corner: a single crossing.
+        Dim F As New MOD_Footings.Footing(False)
+        F.Shape = ShapeEnum.Rectilinear : F.Bx = 2 : F.By = 2 : F.THETA = 45 : F.T = 1 : F.z = {0.0}
+        Dim X1() As Double = Nothing, Y1() As Double = Nothing
+        F.GeneratePathPTS(X1, Y1, True)
+        Dim yView As Double = Y1.Max
+        Dim G As New MODgraphs.GraphSetting With {.Xmin = -5, .Ymax = 5, .ScaleX = 10, .ScaleY = 10}
+        Dim MyI As MODprojectInfo.ProjectInformation = Nothing
+        Dim DS As MOD_DesignSectionClass.DesignSection = Nothing
+        F.GenerateDetectionPathSideView(0, yView, G, 0, 0, 0, MyI, DS, 1.0)
+        Assert.Equal(0, F.DetectPath.GRP.PointCount)
+    End Sub
+
+    <Fact>
+    Public Sub CircularFootingKeepsItsShapeThroughTheTextFile()
+        Dim F As New MOD_Footings.Footing(False)
+        F.Name = "F1" : F.Shape = MOD_Footings.Footing.Shape_CIRC : F.Bx = 2 : F.By = 2
+        F.AverageLoad = {False} : F.IsActive = {True} : F.TreatAsPointLoad = {False}
+        F.z = {0.0} : F.P = {100.0} : F.Vx = {0.0} : F.Vy = {0.0} : F.Mx = {0.0} : F.Myy = {0.0}
+        Dim S As String = ""
+        F.FootingToString(S, "|", 12.0)
+        Dim F2 As New MOD_Footings.Footing(False)
+        F2.StringToFooting(S, 0, 12.0, "|")
+        Assert.Equal(MOD_Footings.Footing.Shape_CIRC, F2.Shape)
+        Assert.Equal(100.0, F2.P(0), 9)
+    End Sub
 End Class
