@@ -101,4 +101,28 @@ Public Class DesignCheckTests
         ' 8 cm: 80 / 20 - 1 = 3, held at 2
         Assert.Equal(2.0, CDbl(R_Seismic.Invoke(Nothing, New Object() {8.0, 1.0, 0.2, 2, 1.0, 1.0})), 9)
     End Sub
+    <Fact>
+    Public Sub GfrpMaterialWithOneBarGivesItsStrength()
+        ' The standard table cut down to its first pair, bar 0.25 with 124.5.
+        Dim M As New MOD_GFRP_Material.GFRP_Material
+        M.SetStandardASTM_D7957(1)
+        M.DiamCombos.RemoveRange(1, M.DiamCombos.Count - 1)
+        M.ResetDfys()
+        Assert.Equal(124.5, M.GetFy(0.25), 9)
+    End Sub
+
+    <Fact>
+    Public Sub GfrpMinimumShearAreaUsesTheUltimateStrength()
+        ' Rectangular web 12 in, fc 4 ksi, stirrups #4 (0.5 in, fy 108 ksi) at 6 in, in ground:
+        ' ffv = 108 x 1.0 x 0.7 = 75.6; Av = max(0.24 x 2 x 12 x 6, 0.05 x 12 x 6) / 75.6 = 0.457143
+        Dim M As New MOD_GFRP_Material.GFRP_Material
+        M.SetStandardASTM_D7957(1)
+        M.ResetDfys()
+        ' a new section takes its bars from the rebar table the program loads at start
+        If MOD_Concrete.Rebars Is Nothing Then ReDim MOD_Concrete.Rebars(0)
+        Dim C As New MOD_ConcreteSections.ConcreteSection
+        C.Type = 0 : C.Bf = 12 : C.Fc = 4 : C.Sv = 6 : C.Rv.D = 0.5
+        Dim MyI As New MODprojectInfo.ProjectInformation With {.UnitSystem = 1}
+        Assert.Equal(0.457143, MOD_GRPD_Design_Codes.GFRP_DesignCode.MinShearReinfArea(C, M, MyI), 6)
+    End Sub
 End Class
