@@ -1,0 +1,36 @@
+Imports DEEPEX2014
+Imports DEEPEX2014.MOD_InclinoViewer
+
+''' <summary>
+''' The inclinometer job (SiteMaster): readings processed against their base reading, readings
+''' sorted by date, zone time graphs, the instrument's and the site's stored settings, and the
+''' spiral and transpose corrections read from the probe makers' files and kept in the site folder.
+''' </summary>
+Public Class InclinometerTests
+
+    ' A reading of n points with the same increment A0 = B0 = a at every depth.
+    Private Shared Function NewReading(n As Integer, a As Double, Optional d As Date = Nothing) As Reading
+        Dim R As New Reading With {.MyDate = d}
+        ReDim R.EL(n - 1), R.Z(n - 1), R.A0(n - 1), R.B0(n - 1), R.Va(n - 1), R.Vb(n - 1)
+        For i = 0 To n - 1
+            R.Z(i) = 0.5 * (i + 1) : R.EL(i) = 100 - R.Z(i) : R.A0(i) = a : R.B0(i) = a
+        Next
+        Return R
+    End Function
+
+    Private Shared Function NewFolder() As String
+        Dim D = IO.Path.Combine(IO.Path.GetTempPath(), "inclino-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(D)
+        Return D
+    End Function
+
+    <Fact>
+    Public Sub ReadingsAreProcessedWithAnEmptySlotInTheList()
+        ' the list may hold an empty slot; processing, with the bottom point removed, goes on
+        Dim I As New Inclino
+        I.Readings = {NewReading(3, 1), Nothing, NewReading(3, 2)}
+        I.ProcessAllReadingCalculations(I.Readings, I, False, True, False)
+        Assert.Equal(2, I.Readings(2).Z.Length)
+    End Sub
+
+End Class
