@@ -33,4 +33,13 @@ Public Class InclinometerTests
         Assert.Equal(2, I.Readings(2).Z.Length)
     End Sub
 
+    <Fact>
+    Public Sub ACustomBaseReadingIsSubtractedAlsoFromEarlierReadings()
+        ' base reading 1 (A0 = 1: Da = 2, 1, 0); reading 0 (A0 = 2: Da = 4, 2, 0) -> CumA = 2, 1, 0
+        Dim I As New Inclino With {.UseCustomBaseReading = True, .BaseReadingIndex = 1}
+        I.Readings = {NewReading(3, 2), NewReading(3, 1), NewReading(3, 3)}
+        I.ProcessAllReadingCalculations(I.Readings, I, False, False, False)
+        Assert.Equal(New Double() {2, 1, 0}, I.Readings(0).CumA)
+    End Sub
+
 End Class
