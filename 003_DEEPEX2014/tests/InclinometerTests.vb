@@ -42,4 +42,14 @@ Public Class InclinometerTests
         Assert.Equal(New Double() {2, 1, 0}, I.Readings(0).CumA)
     End Sub
 
+    <Fact>
+    Public Sub AShorterReadingIsPaddedFromTheBaseReading()
+        Dim I As New Inclino
+        I.Readings = {NewReading(4, 1), NewReading(4, 1), NewReading(3, 2)}
+        I.ProcessAllReadingCalculations(I.Readings, I, False, False, False)
+        Assert.Equal(4, I.Readings(0).Z.Length)
+        Assert.Equal(4, I.Readings(2).Z.Length)
+        Assert.False(I.Readings(2).disregardReading)
+    End Sub
+
 End Class
