@@ -52,4 +52,13 @@ Public Class InclinometerTests
         Assert.False(I.Readings(2).disregardReading)
     End Sub
 
+    <Fact>
+    Public Sub TheCustomBaseReadingFollowsItsReadingWhenReadingsAreSortedByDate()
+        Dim I As New Inclino With {.UseCustomBaseReading = True, .BaseReadingIndex = 0}
+        I.Readings = {NewReading(2, 1, #3/1/2020#), NewReading(2, 1, #2/1/2020#), NewReading(2, 1, #1/1/2020#)}
+        I.SortReadingsWithoutFiles()
+        Assert.Equal(#1/1/2020#, I.Readings(0).MyDate)
+        Assert.Equal(2, I.BaseReadingIndex)
+    End Sub
+
 End Class
