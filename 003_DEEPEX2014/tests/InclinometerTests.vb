@@ -61,4 +61,16 @@ Public Class InclinometerTests
         Assert.Equal(2, I.BaseReadingIndex)
     End Sub
 
+    <Fact>
+    Public Sub AZoneTimeGraphIsClearedWhenALaterReadingLacksTheZone()
+        Dim I As New Inclino
+        I.MyZones(0).IncludeAllReadings = True
+        I.Readings = {NewReading(2, 1, #1/1/2020#), NewReading(2, 1, #2/1/2020#)}
+        I.Readings(1).MyZones = Nothing
+        Dim G As New TimeGraph(0)
+        G.GenerateFromInclinometerZone(0, I)
+        Assert.Null(G.VAL)
+        Assert.Null(G.Xdate)
+    End Sub
+
 End Class
