@@ -73,4 +73,15 @@ Public Class InclinometerTests
         Assert.Null(G.Xdate)
     End Sub
 
+    <Fact>
+    Public Sub TheInstrumentDeltaIsReadBackFromItsSettings()
+        Dim D = NewFolder()
+        IO.File.WriteAllText(IO.Path.Combine(D, "conf.xml"), "<inst id=""0""><name>I1</name><delta>N045</delta></inst>")
+        Dim I As New Inclino With {.MyDIR = D}
+        I.ReadConfigXML(New Saite)
+        Assert.Equal("I1", I.Name)
+        Assert.Equal(45.0, I.delta)
+        IO.Directory.Delete(D, True)
+    End Sub
+
 End Class
