@@ -84,4 +84,17 @@ Public Class InclinometerTests
         IO.Directory.Delete(D, True)
     End Sub
 
+    <Fact>
+    Public Sub AGeokonSpiralFileKeepsItsFourDigitYearDate()
+        Dim D = NewFolder()
+        Dim F = IO.Path.Combine(D, "spiral.txt")
+        IO.File.WriteAllLines(F, {"***", "NAME", "User Comment", "Project: P1", "Date read:            05/05/2015",
+            "Time read:           10:18:36", "Probe: 0.5+", "Probe SN: 23742", "Points: 2", "#   Depth [m]   A0   B0",
+            "1.00,0.2,0,0.3", "0.50,0.1,0,0.4", "", ""})
+        Dim S() As SpiralCorrection = Nothing
+        Call New SpiralCorrection().ImportFromGeokonFile(F, S)
+        Assert.Equal(#5/5/2015 10:18:36 AM#, S(0).MyDate)
+        IO.Directory.Delete(D, True)
+    End Sub
+
 End Class
