@@ -97,4 +97,20 @@ Public Class InclinometerTests
         IO.Directory.Delete(D, True)
     End Sub
 
+    <Fact>
+    Public Sub AnRSTSpiralFileIsReadIntoANewCorrectionZeroedAtItsDeepestPoint()
+        ' rows after the skipped one: 1.0 m A 5.0, 1.5 m A 7.5 -> the deepest (1.5 m) is the zero
+        Dim D = NewFolder()
+        Dim F = IO.Path.Combine(D, "spiral.rst")
+        IO.File.WriteAllLines(F, {"RST", "Name,H1", "x,1", "x,2", "x,3", "Probe,P50", "x,4",
+            "Date (m/d/y),05/05/2015,10:18:36", "Location,100,200", "Elevation,50", "Units,m", "Speed,1",
+            "Reread,1", "Read by,JD", "Trace position: 1", "Comment End:", "Increment,0.5",
+            "Depth,Face A+,Face A-,Face B+,Face B-", "0.500,1,99,1,1", "1.000,1,5.0,1,1", "1.500,1,7.5,1,1"})
+        Dim R As SpiralCorrection = Nothing
+        Call New SpiralCorrection().ImportFromRSTFile(F, R)
+        Assert.Equal("P50", R.Probe)
+        Assert.Equal(New Double() {-2.5, 0}, R.A)
+        IO.Directory.Delete(D, True)
+    End Sub
+
 End Class
