@@ -113,4 +113,17 @@ Public Class InclinometerTests
         IO.Directory.Delete(D, True)
     End Sub
 
+    <Fact>
+    Public Sub SavingFewerSpiralCorrectionsDropsTheOldFiles()
+        Dim D = NewFolder() & "/"
+        Dim S() As SpiralCorrection = {New SpiralCorrection, New SpiralCorrection}
+        S(0).WriteAllXMLs(S, D)
+        Assert.True(IO.File.Exists(D & "SpiralCorrection1.xml"))
+        Dim One() As SpiralCorrection = {S(0)}
+        S(0).WriteAllXMLs(One, D)
+        Assert.True(IO.File.Exists(D & "SpiralCorrection0.xml"))
+        Assert.False(IO.File.Exists(D & "SpiralCorrection1.xml"))
+        IO.Directory.Delete(D, True)
+    End Sub
+
 End Class
