@@ -126,4 +126,15 @@ Public Class InclinometerTests
         IO.Directory.Delete(D, True)
     End Sub
 
+    <Fact>
+    Public Sub SavingNoTransposeCorrectionsDropsTheOldFiles()
+        Dim D = NewFolder() & "/"
+        Dim T As New TransposeCorrection
+        T.WriteAllXMLs({New TransposeCorrection}, D)
+        Assert.True(IO.File.Exists(D & "TransposeCorrection0.xml"))
+        T.WriteAllXMLs(Nothing, D)
+        Assert.False(IO.File.Exists(D & "TransposeCorrection0.xml"))
+        IO.Directory.Delete(D, True)
+    End Sub
+
 End Class
