@@ -137,4 +137,14 @@ Public Class InclinometerTests
         IO.Directory.Delete(D, True)
     End Sub
 
+    <Fact>
+    Public Sub AnUnreadableTimeLineDateIsSkipped()
+        Dim X As New Xml.XmlDocument
+        X.LoadXml("<SiteOption><DisplayDate>40000</DisplayDate><TimeLineStart>bad</TimeLineStart><TimeLineEnd>39000</TimeLineEnd></SiteOption>")
+        Dim O As New MySiteOption With {.TimeLineStart = Date.FromOADate(38000)}
+        O.ReadFromXML(X.DocumentElement.ChildNodes)
+        Assert.Equal(38000.0, O.TimeLineStart.ToOADate())
+        Assert.Equal(39000.0, O.TimeLineEnd.ToOADate())
+    End Sub
+
 End Class
