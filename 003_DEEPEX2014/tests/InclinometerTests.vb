@@ -147,4 +147,12 @@ Public Class InclinometerTests
         Assert.Equal(39000.0, O.TimeLineEnd.ToOADate())
     End Sub
 
+    <Fact>
+    Public Sub APlanWithoutAScaleIsDrawnUpToADateWithoutAnError()
+        Dim P As New SiteImage
+        Using B As New Drawing.Bitmap(20, 20), G = Drawing.Graphics.FromImage(B)
+            P.DrawMyPlanImageWithTimeLimit(G, New Saite, 1.0, False, 0, 0, False, #1/1/2020#, False, 0, False, False, False, Nothing, Nothing)
+        End Using
+    End Sub
+
 End Class
