@@ -155,4 +155,17 @@ Public Class InclinometerTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub SavingASiteWithoutTopoAlertSetsDropsTheOldAlertsFile()
+        Dim D = NewFolder()
+        Dim S As New Saite With {.MyFileDir = D}
+        S.CreateSiteBasicDirectories(D)
+        Dim F = IO.Path.Combine(D, "_TOPOALERTS", "TopoAlerts.xml")
+        IO.File.WriteAllText(F, "<BuildingDamageActionLevelLimitSetList/>")
+        S.TopoAlertLimitSets.Clear()
+        S.SaveSite()
+        Assert.False(IO.File.Exists(F))
+        IO.Directory.Delete(D, True)
+    End Sub
+
 End Class
