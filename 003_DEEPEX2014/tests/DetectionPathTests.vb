@@ -1,0 +1,80 @@
+Imports DEEPEX2014
+Imports System.Drawing
+
+''' <summary>
+''' Picking in the section view: the outlines built around the drawn objects, and the hit tests
+''' that select what lies under a click and report whether the selection changed.
+''' </summary>
+Public Class DetectionPathTests
+
+    Private Shared Function Settings() As MODgraphs.GraphSetting
+        Dim MyG As MODgraphs.GraphSetting
+        MyG.Xmin = -20 : MyG.Xmax = 20 : MyG.Ymin = -20 : MyG.Ymax = 0
+        MyG.ScaleX = 10 : MyG.ScaleY = 10
+        Return MyG
+    End Function
+
+    Private Shared Function Box(ByVal x As Integer, ByVal y As Integer) As MOD_NewDrawingFunctions.DetectionPath
+        Dim DP As New MOD_NewDrawingFunctions.DetectionPath(0, 0, 0, 0)
+        DP.GRP.AddRectangle(New Rectangle(x, y, 20, 20))
+        Return DP
+    End Function
+
+    Private Shared Function Line(ByVal DP As MOD_NewDrawingFunctions.DetectionPath) As ModBorings.SurfaceLine
+        Return New ModBorings.SurfaceLine With {.DetectPath = DP, .PT = {New ModMain.Dpoint With {.X = 0, .Y = 0}}}
+    End Function
+
+    <Fact>
+    Public Sub ASurfaceLineWithoutOutlineDoesNotHideTheHitOnAnother()
+        ' line 0 lies under the click; line 1 has never been drawn, so it has no outline yet
+        Dim L As New List(Of ModBorings.SurfaceLine) From {Line(Box(0, 0)), Line(Nothing)}
+        Dim Changed As Boolean
+        Dim Sel() As Integer = Nothing, SelPt() As Integer = Nothing
+        Assert.True(MOD_NewDrawingFunctions.DetectSurfaceLineAndPointPixel(L, 10, 10, Changed, Sel, SelPt))
+        Assert.Equal(0, Sel(0))
+        Assert.True(L(0).DetectPath.IsSelected)
+    End Sub
+
+    <Fact>
+    Public Sub SelectingTheSecondSurfaceLineIsReportedAsAChange()
+        Dim L As New List(Of ModBorings.SurfaceLine) From {Line(Box(100, 100)), Line(Box(0, 0))}
+        Dim Changed As Boolean = False
+        Dim Sel() As Integer = Nothing, SelPt() As Integer = Nothing
+        Assert.True(MOD_NewDrawingFunctions.DetectSurfaceLineAndPointPixel(L, 10, 10, Changed, Sel, SelPt))
+        Assert.True(L(1).DetectPath.IsSelected)
+        Assert.True(Changed)
+    End Sub
+
+    <Fact>
+    Public Sub SelectingACustomWaterSurfaceIsReportedAsAChange()
+        Dim H As New MOD_StageHolders.StageHolder
+        H.Water.DetectPathL = New MOD_NewDrawingFunctions.DetectionPath(0, 0, 0, 0)
+        H.Water.DetectPathR = New MOD_NewDrawingFunctions.DetectionPath(0, 0, 0, 0)
+        H.S.Add(New MOD_StageClass.Stage)
+        H.S(0).Water.UseCustomSurface = True
+        H.S(0).Water.CustomSurface.DetectPath = Box(0, 0)
+        Dim Changed As Boolean = False
+        Assert.Equal(0, MOD_NewDrawingFunctions.DetectWaterPixel(New List(Of MOD_StageHolders.StageHolder) From {H}, 10, 10, Changed, 0))
+        Assert.True(H.S(0).Water.CustomSurface.DetectPath.IsSelected)
+        Assert.True(Changed)
+    End Sub
+
+    <Fact>
+    Public Sub ClearingTheLeftWaterLineOfALaterStageIsReportedAsAChange()
+        Dim HL As New List(Of MOD_StageHolders.StageHolder)
+        For i = 0 To 1
+            Dim H As New MOD_StageHolders.StageHolder
+            H.Water.DetectPathL = Box(100, 100)
+            H.Water.DetectPathR = Box(200, 200)
+            H.S.Add(New MOD_StageClass.Stage)
+            HL.Add(H)
+        Next
+        HL(1).Water.DetectPathL.IsSelected = True
+        ' a click on empty ground clears that selection
+        Dim Changed As Boolean = False
+        Assert.Equal(-1, MOD_NewDrawingFunctions.DetectWaterPixel(HL, 10, 10, Changed, 0))
+        Assert.False(HL(1).Water.DetectPathL.IsSelected)
+        Assert.True(Changed)
+    End Sub
+
+End Class
