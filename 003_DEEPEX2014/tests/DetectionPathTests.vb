@@ -77,4 +77,21 @@ Public Class DetectionPathTests
         Assert.True(Changed)
     End Sub
 
+    <Fact>
+    Public Sub AWallSurchargeOutlineReachesItsSecondPoint()
+        ' a lateral load on the wall at X 0 from Z 0 down to Z -5, 2 per unit length at both ends
+        Dim SU As New MOD_StripSurcharges.Surcharge With {.IsOnWall = True, .X1 = 0, .X2 = 0}
+        SU.RedimPreserveStages(0)
+        SU.Q(0).IsActive = True : SU.Q(0).Z1 = 0 : SU.Q(0).Z2 = -5 : SU.Q(0).qX1 = 2 : SU.Q(0).qX2 = 2
+        Dim ST As New List(Of MOD_StageClass.Stage) From {New MOD_StageClass.Stage With {.SurfaceL = {New ModMain.Dpoint}}}
+        Dim MyI As MODprojectInfo.ProjectInformation
+        Dim DP As New MOD_NewDrawingFunctions.DetectionPath(0, 0, 0, 0)
+        Using bmp As New Bitmap(200, 200), g = Graphics.FromImage(bmp)
+            MOD_NewDrawingFunctions.DrawSurchargeGeneral_Sprite(g, SU, ST, 0, Settings(), MyI, 1.0, 0, 0, DP)
+        End Using
+        ' the two base points of the outline are 5 m = 50 px apart, one under the other
+        Assert.Equal(DP.X(0), DP.X(1))
+        Assert.Equal(50, DP.Y(1) - DP.Y(0))
+    End Sub
+
 End Class
