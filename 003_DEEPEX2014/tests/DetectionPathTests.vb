@@ -94,4 +94,20 @@ Public Class DetectionPathTests
         Assert.Equal(50, DP.Y(1) - DP.Y(0))
     End Sub
 
+    <Fact>
+    Public Sub TheRightWaterLineWithCustomLimitsStartsAtTheWall()
+        Dim WT As New MODwater.GroundWaterStageData With {.Z = -2, .Zexc = -4}
+        Dim WL As New MOD_WallTemplate.WallInstance With {.X = 0}
+        Dim MyI As MODprojectInfo.ProjectInformation
+        MyI.Top = 0 : MyI.Bottom = -20
+        Dim DP As New MOD_NewDrawingFunctions.DetectionPath(0, 0, 0, 0)
+        Using bmp As New Bitmap(10, 10), g = Graphics.FromImage(bmp)
+            DP.GenerateFromGroundWaterTable(g, WT, New MOD_StageClass.Stage, 0, Settings(), MyI, WL, True, -15.0, 15.0, 0, 0, DP, True, 0, New MOD_DesignSectionClass.DesignSection)
+        End Using
+        ' the line on the excavation side runs from the back of the wall to the right limit
+        Assert.Equal(CInt((WL.X + WL.W() + 20) * 10), DP.Handle.X)
+        Assert.False(DP.GRP.IsVisible(60, 40))
+        Assert.True(DP.GRP.IsVisible(300, 40))
+    End Sub
+
 End Class
