@@ -110,4 +110,19 @@ Public Class DetectionPathTests
         Assert.True(DP.GRP.IsVisible(300, 40))
     End Sub
 
+    <Fact>
+    Public Sub AZeroPrescribedRotationStillGetsAnOutline()
+        Dim P As New List(Of MOD_PrescribedConditions.PrescribedLoad)
+        MOD_PrescribedConditions.PrescribedLoad.Add_PrescribedLoad(P, 0.0, 5.0, 0, -3.0, 0, 2, 0, 0)
+        P(0).DetectPath = New MOD_NewDrawingFunctions.DetectionPath(0, 0, 0, 0)
+        Dim MyI As MODprojectInfo.ProjectInformation
+        Using bmp As New Bitmap(10, 10), g = Graphics.FromImage(bmp)
+            P(0).DetectPath.GenerateFromPrescribed(g, P(0), 0, 10.0, 10.0, 0.0, 0.0, MyI, 1.0, P(0).DetectPath)
+        End Using
+        ' the arc is drawn 20 px right of the point (50, 30)
+        Assert.True(P(0).DetectPath.GRP.PointCount > 0)
+        Dim R = P(0).DetectPath.GRP.GetBounds()
+        Assert.InRange(R.Right, 65.0F, 80.0F)
+    End Sub
+
 End Class
