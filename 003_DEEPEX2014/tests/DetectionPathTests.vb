@@ -125,4 +125,47 @@ Public Class DetectionPathTests
         Assert.InRange(R.Right, 65.0F, 80.0F)
     End Sub
 
+    <Fact>
+    Public Sub AWaleBeamOutlineLeavesTheSectionTypeAsStored()
+        Dim P3 As New MOD_3D_Project.Project3D_Deep
+        P3.GeneralInfo.ConvDX = 1
+        ' a new wale section sets up its concrete section from the rebar table the program loads at start
+        If MOD_Concrete.Rebars Is Nothing Then ReDim MOD_Concrete.Rebars(0)
+        ' a steel wale of one rectangular section
+        Dim WS As New MOD_Wales.WaleSection With {.Type = 0, .nBeams = 1}
+        WS.BM.Type = MOD_ConcreteDetailSection.BeamTypes.Rect : WS.BM.D = 0.3 : WS.BM.bf = 0.3
+        Dim W As New MOD_WaleBeams.WaleBeam With {.WalerSectionType = 0, .Index = 0}
+        W.DetectPath = New MOD_NewDrawingFunctions.DetectionPath(0, 0, 0, 0)
+        Dim MyI As MODprojectInfo.ProjectInformation
+        MyI.ConvDX = 1
+        W.DetectPath.GenerateFromWaleBeam(Nothing, W, New List(Of MOD_Wales.WaleSection) From {WS}, 0, Settings(), MyI, 0, 0, P3)
+        Assert.Equal(CInt(MOD_ConcreteDetailSection.BeamTypes.Rect), WS.BM.Type)
+    End Sub
+
+    <Fact>
+    Public Sub AHydraulicWaleWithoutMultipleBeamsIsOutlinedAsOneBeam()
+        Dim keep = MOD_3D_Project.Project3D
+        Try
+            Dim P3 As New MOD_3D_Project.Project3D_Deep
+            ReDim P3.Steel(0)
+            P3.GeneralInfo.ConvDX = 1
+            MOD_3D_Project.Project3D = P3
+            ' three beams are stored, but the section does not use multiple beams
+            Dim HW As New MOD_HydraulicWales.HydraulicWale(0, False)
+            HW.UseMultipleBeams = False : HW.nBeams = 3 : HW.Cclear = 1
+            HW.MainSection.Type = MOD_ConcreteDetailSection.BeamTypes.Rect : HW.MainSection.D = 1 : HW.MainSection.bf = 1
+            P3.HydraulicWalers.Add(HW)
+            Dim SP As New MOD_Supports.Support With {.X = 0, .Z = -5, .IsActive = {True}}
+            SP.DetectPath = New MOD_NewDrawingFunctions.DetectionPath(0, 0, 0, 0)
+            Dim WP As New MOD_WaleBeams.WaleSupport With {.UseHydraulicWalers = True, .SectionIndex = 0}
+            Dim MyI As MODprojectInfo.ProjectInformation
+            MyI.ConvDX = 1
+            SP.DetectPath.GenerateFromWaleBeamSupport(SP, WP, New List(Of MOD_Wales.WaleSection), 0, Settings(), MyI, 0, 0, P3)
+            ' one 1 m section is 10 px tall at this scale; three of them 2 m apart would span 50 px
+            Assert.InRange(SP.DetectPath.GRP.GetBounds().Height, 9.0F, 11.0F)
+        Finally
+            MOD_3D_Project.Project3D = keep
+        End Try
+    End Sub
+
 End Class
