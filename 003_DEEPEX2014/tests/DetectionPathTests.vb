@@ -168,4 +168,29 @@ Public Class DetectionPathTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub ABelledStoneColumnOutlineKeepsEachSideOnItsSide()
+        Dim keep = MOD_3D_Project.Project3D
+        Try
+            MOD_3D_Project.Project3D = New MOD_3D_Project.Project3D_Deep
+            MOD_3D_Project.Project3D.StoneColumnSections.Add(New MOD_StoneColumn.StoneColumn With {.D = 1})
+            ' a vertical column 10 long at X 0, diameter 1, with a bell of diameter 2 at its foot
+            Dim C As New MOD_PILE_DEEPFND.Helical_Pile With {.GeneralType = 2, .X = 0, .Z = 0, .Angle = 90,
+                .UseBelledCaisson = True, .BelledDiam = 2, .BelledHeight = 2, .BelledTbase = 1}
+            C.Li.Add(New MOD_Lsection.Lsection(10, 0))
+            Dim MyI As MODprojectInfo.ProjectInformation
+            MyI.ConvDX = 1
+            Dim DP As New MOD_NewDrawingFunctions.DetectionPath(0, 0, 0, 0)
+            DP.GenerateFromPile(C, 0, Settings(), MyI, DP, 0, 0, 1.0, Nothing)
+            ' the axis is at pixel X 200; the outline runs down one side (4 points) and back up the other
+            Assert.Equal(8, DP.PTS.Length)
+            For i = 0 To 3
+                Assert.True(DP.PTS(i).X < 200, "point " & i & " at " & DP.PTS(i).X)
+                Assert.True(DP.PTS(i + 4).X > 200, "point " & (i + 4) & " at " & DP.PTS(i + 4).X)
+            Next
+        Finally
+            MOD_3D_Project.Project3D = keep
+        End Try
+    End Sub
+
 End Class
