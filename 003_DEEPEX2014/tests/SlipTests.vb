@@ -122,4 +122,20 @@ Public Class SlipTests
         Assert.Equal(1.592, ho, 3)
         Assert.Equal(28.08, W.SainFlou_p3(10.0, ho, 4.4, 2, Nothing, Nothing, "o"), 2)
     End Sub
+
+    <Fact>
+    Public Sub SummaryKeepsSupportsNumberedBeyondTheStages()
+        ' One calculated stage and two supports active in it: the summary's largest reaction is
+        ' the second support's 300 (the stage list is not read at the support's number).
+        Dim DS As New MOD_DesignSectionClass.DesignSection
+        DS.Staging.Add(New MOD_StageHolders.StageHolder)
+        DS.Staging(0).S.Add(New MOD_StageClass.Stage With {.IsCalculated = True})
+        For Each r In {100.0, 300.0}
+            DS.Supports.Add(New MOD_Supports.Support With {.IsActive = {True}, .Rmax = r})
+        Next
+        Dim G As New GlobalResults
+        G.CheckSupportR(G, DS, 0)
+        Assert.Equal(300.0, G.SupportR.MaxVal)
+        Assert.Equal(1, G.SupportR.IndexMAX)
+    End Sub
 End Class
