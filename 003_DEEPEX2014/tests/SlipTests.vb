@@ -138,4 +138,18 @@ Public Class SlipTests
         Assert.Equal(300.0, G.SupportR.MaxVal)
         Assert.Equal(1, G.SupportR.IndexMAX)
     End Sub
+
+    <Fact>
+    Public Sub SummaryResetForgetsTheStageOfTheLastRun()
+        ' A result recorded at stage 2, then reset and given a support reaction, which records no
+        ' stage: its stage is unknown (-1), not the 2 of the run before.
+        Dim LR As New LocalResult(0, "Support Reaction")
+        LR.IsActive = True
+        LR.CheckResult(LR, 50.0, -20.0, 0, 0, 0, True, 2, 2, True)
+        LR.ResetResults("")
+        LR.IsActive = True
+        LR.CheckResult(LR, 80.0, -10.0, 0, 0, 1, True, -1, -1, True)
+        Assert.Equal(-1, LR.STindexMAX)
+        Assert.Equal(-1, LR.STindexABS)
+    End Sub
 End Class
