@@ -152,4 +152,18 @@ Public Class SlipTests
         Assert.Equal(-1, LR.STindexMAX)
         Assert.Equal(-1, LR.STindexABS)
     End Sub
+
+    <Fact>
+    Public Sub HelicalPileReportsItsSettlement()
+        ' Stage 0 moves -0.01 and -0.02, stage 1 +0.001 and -0.03: the pile settles -0.03 over
+        ' all stages, and -0.02 in stage 0.
+        Dim R As New HelicalPileResults
+        R.Redim_ResultsNstages(1, False, 1)
+        ReDim R.StressPoints(1)
+        R.StressPoints(0).PYpileRES = {New PYpileResult With {.DZ = -0.01}, New PYpileResult With {.DZ = -0.02}}
+        R.StressPoints(1).PYpileRES = {New PYpileResult With {.DZ = 0.001}, New PYpileResult With {.DZ = -0.03}}
+        R.SetMaxMinValuesFromAllStages()
+        Assert.Equal(-0.03, R.GetReportDZ(), 9)
+        Assert.Equal(-0.02, R.GetReportDZ(0), 9)
+    End Sub
 End Class
