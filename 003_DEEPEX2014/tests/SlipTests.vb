@@ -166,4 +166,21 @@ Public Class SlipTests
         Assert.Equal(-0.03, R.GetReportDZ(), 9)
         Assert.Equal(-0.02, R.GetReportDZ(0), 9)
     End Sub
+
+    <Fact>
+    Public Sub HelicalPileGovernsByItsCompressionRatio()
+        ' Stage 0: compression ratio 0.5 (total 0.9); stage 1: compression 0.6 (total 0.7). The
+        ' governing compression stage is 1, with ratio 0.6 and load 72.
+        Dim R As New HelicalPileResults
+        R.Redim_ResultsNstages(1, False, 1)
+        R.IsActive = {True, True}
+        R.StressCheckGEOcomp = {0.5, 0.6}
+        R.StressCheckGEO = {0.9, 0.7}
+        R.PallGEO = {100.0, 120.0}
+        R.Fx = {50.0, 72.0}
+        R.DetermineCriticalLoadsAndStages()
+        Assert.Equal(1, R.iCritComp)
+        Assert.Equal(0.6, R.RATmaxCompression, 9)
+        Assert.Equal(72.0, R.FmaxComp, 9)
+    End Sub
 End Class
