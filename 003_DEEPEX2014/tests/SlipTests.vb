@@ -183,4 +183,22 @@ Public Class SlipTests
         Assert.Equal(0.6, R.RATmaxCompression, 9)
         Assert.Equal(72.0, R.FmaxComp, 9)
     End Sub
+
+    <Fact>
+    Public Sub HelicalPileEnvelopeTableTakesALaterStageWithMoreNodes()
+        ' Stage 0 has two nodes, stage 1 three: the envelope over both stages is +20 / -5 at the
+        ' head nodes of stage 0.
+        Dim R As New HelicalPileResults
+        R.IsActive = {True, True}
+        ReDim R.StressPoints(1)
+        R.StressPoints(0).Z = {0.0, -1.0}
+        R.StressPoints(0).PYpileRES = {New PYpileResult With {.MTOP_XX = 10}, New PYpileResult With {.MBOT_XX = -5}}
+        R.StressPoints(1).Z = {0.0, -1.0, -2.0}
+        R.StressPoints(1).PYpileRES = {New PYpileResult With {.MTOP_XX = 20}, New PYpileResult, New PYpileResult}
+        Dim MyI As New MODprojectInfo.ProjectInformation
+        MODprojectInfo.ResetProjectInfo(MyI, 2)
+        Dim S = R.GenerateEnvelopeCustomTable(0, 1, MyI, False, Nothing)
+        Assert.Equal(20.0, CDbl(S(2, 2)))
+        Assert.Equal(-5.0, CDbl(S(1, 3)))
+    End Sub
 End Class
