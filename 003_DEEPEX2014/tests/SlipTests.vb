@@ -201,4 +201,20 @@ Public Class SlipTests
         Assert.Equal(20.0, CDbl(S(2, 2)))
         Assert.Equal(-5.0, CDbl(S(1, 3)))
     End Sub
+
+    <Fact>
+    Public Sub HollowSquareShaftTakesItsElasticModulus()
+        ' Hollow square shaft 10 wide, wall 1: I = (10^4 - 8^4) / 12 = 492, S = I / 5 = 98.4.
+        Dim old3D = Project3D
+        Try
+            Project3D = New Project3D_Deep
+            MODprojectInfo.ResetProjectInfo(Project3D.GeneralInfo, 2)
+            If MOD_Concrete.Rebars Is Nothing Then ReDim MOD_Concrete.Rebars(0)
+            Dim H As New Helical_Anchor With {.SectionType = 2, .Dp = 10, .Tp = 1}
+            H.RecalculateBasicProperties()
+            Assert.Equal(98.4, H.Sxx, 6)
+        Finally
+            Project3D = old3D
+        End Try
+    End Sub
 End Class
