@@ -217,4 +217,13 @@ Public Class SlipTests
             Project3D = old3D
         End Try
     End Sub
+
+    <Fact>
+    Public Sub HydraulicStrutConvertsItsConnectorLength()
+        ' A connector 0.55 m long in a project switched to feet (3.28084 ft a metre).
+        Dim H As New HydraulicStrut(False) With {.Lconnect = 0.55}
+        Dim U As New ModMain.UnitConversion With {.L = 3.28084}
+        H.ModifyUnits(U, False)
+        Assert.Equal(0.55 * 3.28084, H.Lconnect, 9)
+    End Sub
 End Class
