@@ -226,4 +226,24 @@ Public Class SlipTests
         H.ModifyUnits(U, False)
         Assert.Equal(0.55 * 3.28084, H.Lconnect, 9)
     End Sub
+
+    <Fact>
+    Public Sub WalerCopyCarriesItsJackAndJoint()
+        ' The waler form loads a jack from the database into a copy and copies it back: the jack's
+        ' designation, the joint type and the joint's shear capacities go with it.
+        Dim old3D = Project3D
+        Try
+            Project3D = New Project3D_Deep
+            ReDim Project3D.Steel(0)
+            Dim A As New HydraulicWale(2, False) With {.JackDesignation = "HW-150", .JointMain_Type = 2, .SpecifyJointShearCap = True, .VCAP_JOINT_ALL = 150, .VCAP_JOINT_ULT = 225}
+            Dim B As New HydraulicWale(2, False)
+            A.Copy(B, False)
+            Assert.Equal("HW-150", B.JackDesignation)
+            Assert.Equal(2, B.JointMain_Type)
+            Assert.True(B.SpecifyJointShearCap)
+            Assert.Equal({150.0, 225.0}, {B.VCAP_JOINT_ALL, B.VCAP_JOINT_ULT})
+        Finally
+            Project3D = old3D
+        End Try
+    End Sub
 End Class
