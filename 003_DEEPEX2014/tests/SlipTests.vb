@@ -246,4 +246,25 @@ Public Class SlipTests
             Project3D = old3D
         End Try
     End Sub
+
+    <Fact>
+    Public Sub GraphContainerKeepsItsStartTimeAndCurveWidth()
+        ' A monitoring graph from 5 March 2024 18:00 with a curve 3 wide, saved and read back.
+        Dim G As New GraphContainer With {.MyDate1 = New Date(2024, 3, 5, 18, 0, 0), .MyDate2 = New Date(2024, 4, 1)}
+        Dim c As New correlationControl.GraphCurve("A", Drawing.Color.Red, {0.0, 1.0}, {0.0, 2.0})
+        c.Width = 3
+        G.Curves.Add(c)
+        Dim sb As New Text.StringBuilder
+        Using w = Xml.XmlWriter.Create(sb)
+            w.WriteStartElement("GRAPHS")
+            G.WriteToXML(w, "0")
+            w.WriteEndElement()
+        End Using
+        Dim doc As New Xml.XmlDocument
+        doc.LoadXml(sb.ToString)
+        Dim L As List(Of GraphContainer) = Nothing
+        GraphContainer.ReadXMLlist(doc.DocumentElement.ChildNodes, L)
+        Assert.Equal(New Date(2024, 3, 5, 18, 0, 0), L(0).MyDate1)
+        Assert.Equal(3.0F, L(0).Curves(0).Width)
+    End Sub
 End Class
