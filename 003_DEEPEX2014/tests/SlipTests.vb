@@ -267,4 +267,20 @@ Public Class SlipTests
         Assert.Equal(New Date(2024, 3, 5, 18, 0, 0), L(0).MyDate1)
         Assert.Equal(3.0F, L(0).Curves(0).Width)
     End Sub
+
+    <Fact>
+    Public Sub SmallStrainStiffnessOnLevelGround()
+        ' Level ground (0) on both sides, the wall active over 10 and a settlement of 0.03: strain
+        ' 4/3 x 0.03 / 10 = 0.004, so an HS-small soil (Go 100000, g70 0.0002, v 0.3) has
+        ' E = 2 x 100000 / (1 + 0.375 x 0.004 / 0.0002) x 1.3 = 30588.2.
+        Dim ST As New MOD_StageClass.Stage With {.SETTL_Max = 0.03, .WallTopActive = 10, .WallBottomActive = 0}
+        ST.SurfaceL = {New Dpoint With {.X = -50, .Y = 0}, New Dpoint With {.X = 0, .Y = 0}}
+        ST.SurfaceR = {New Dpoint With {.X = 0, .Y = 0}, New Dpoint With {.X = 50, .Y = 0}}
+        Dim MyI As New MODprojectInfo.ProjectInformation With {.ConvDX = 1}
+        Dim SL As New List(Of MODsoils.Soil) From {New MODsoils.Soil, New MODsoils.Soil With {.SpringType = 3, .Go = 100000, .g70 = 0.0002, .v = 0.3, .E = 10000}}
+        Dim E() As Double = Nothing
+        Dim HS As New HSsmall_Calculator
+        HS.SetStageEsoils(ST, MyI, E, SL)
+        Assert.Equal(30588.2, E(1), 1)
+    End Sub
 End Class
