@@ -8,6 +8,11 @@ Imports DEEPEX2014.MOD_InclinoViewer
 ''' </summary>
 Public Class InclinometerTests
 
+    Public Sub New()
+        ' as opening SiteMaster does (a project read before may have left none)
+        If MySite Is Nothing Then MySite = New Saite()
+    End Sub
+
     ' A reading of n points with the same increment A0 = B0 = a at every depth.
     Private Shared Function NewReading(n As Integer, a As Double, Optional d As Date = Nothing) As Reading
         Dim R As New Reading With {.MyDate = d}
@@ -168,4 +173,41 @@ Public Class InclinometerTests
         IO.Directory.Delete(D, True)
     End Sub
 
+    Private Shared Function ReadGeokon(FileText As String, ByRef R As MOD_InclinoViewer.Reading) As Boolean
+        Dim Fr As New IO.StreamReader(New IO.MemoryStream(Text.Encoding.ASCII.GetBytes(FileText)))
+        Dim MyI As New MOD_InclinoViewer.Inclino With {.DepthStp = 0.5, .Z_Point = 100}
+        Dim Echo As String = "", iRead As String = "1", Dates As Boolean = True
+        Return New MOD_Manufacturers.GeokonReader().ReadDataFile(R, Fr, MyI, Dates, iRead, Echo)
+    End Function
+
+    Private Const Header As String = "GK-604" & vbLf & "***" & vbLf & "DATE:15/07/2023" & vbLf & "TIME:10:30" & vbLf &
+        "Serial:1" & vbLf & "Version:1" & vbLf
+
+    <Fact>
+    Public Sub GeokonFileEndingEarlyKeepsTheReadDepthsAndStepsUpFromThem()
+        ' 4 rows declared, 2 read (stored from the last index): Z(3) = 10, Z(2) = 9.5; the two unread
+        ' rows step up by 0.5 from the last read one: Z(1) = 9, Z(0) = 8.5.
+        Dim R As MOD_InclinoViewer.Reading = Nothing
+        Assert.True(ReadGeokon(Header & "Readings:4" & vbLf & "Depth,A+,A-,B+,B-" & vbLf &
+                               "10,100,-100,50,-50" & vbLf & "9.5,100,-100,50,-50" & vbLf, R))
+        Assert.Equal({8.5, 9.0, 9.5, 10.0}, R.Z)
+        Assert.Equal(90.0, R.EL(3), 9)
+    End Sub
+
+    <Fact>
+    Public Sub PointTableTakesTheIncrementCurvesAtItsDepths()
+        ' Reading at Z = 0 and 2; at the table's depth 1 every curve is the mean of its two values:
+        ' IncA (2 + 4) / 2 = 3, IncB (6 + 10) / 2 = 8.
+        Dim R As New MOD_InclinoViewer.Reading
+        R.Z = {0, 2} : R.Da = {1, 1} : R.Db = {1, 1} : R.CumA = {1, 1} : R.CumB = {1, 1}
+        R.RotA = {1, 1} : R.RotB = {1, 1} : R.IncA = {2, 4} : R.IncB = {6, 10}
+        Dim T As New MOD_InclinoViewer.ReadingPointTable
+        T.Z = {1} : T.DA = {0} : T.DB = {0} : T.CumA = {0} : T.CumB = {0}
+        T.RotA = {0} : T.RotB = {0} : T.IncA = {0} : T.IncB = {0}
+
+        T.SetValuesFromReading(R)
+
+        Assert.Equal(3.0, T.IncA(0), 9)
+        Assert.Equal(8.0, T.IncB(0), 9)
+    End Sub
 End Class
