@@ -17,21 +17,22 @@ Partial Module MOD_ConcreteDetailSection
     End Enum
 End Module
 Partial Module MOD_ConcreteDetailSection
+    ' SteelBeam.Type codes (0 I-section, 1 pipe, 2 hollow box, 3 channel, 6 solid rectangle); the tee has none (14).
     Public Enum BeamTypes
-        CBEAM
-        HBEAM
-        HOLLOWTUBE
-        Pipe
-        Angle
-        BUILTUP_I
-        CHANNEL
-        RECTANGULAR_BAR_UP
-        Rect
-        SECTION_PIPE
-        TEE
-        Tube
-        W
-        WSHAPE_U_OPEN
+        CBEAM = 3
+        HBEAM = 0
+        HOLLOWTUBE = 2
+        Pipe = 1
+        Angle = 6
+        BUILTUP_I = 2
+        CHANNEL = 3
+        RECTANGULAR_BAR_UP = 6
+        Rect = 2
+        SECTION_PIPE = 1
+        TEE = 14
+        Tube = 3
+        W = 0
+        WSHAPE_U_OPEN = 0
     End Enum
 End Module
 Partial Module MOD_ConcreteDetailSection
