@@ -11,7 +11,7 @@ Partial Module MOD_SteelBeamCalculator
             Dim L1 As Boolean
             ' These shapes keep the gross area whatever the compactness flags say.
             If S.Type = SteelShape.Solid_Round_Bar Or S.Type = SteelShape.Rectangular_Tube Then Return Aeff
-            If S.Type = SteelShape.I_Beam_Single Then L1 = True
+            If S.Type = SteelShape.PipeSection Then L1 = True
             If L1 Then
                 Dim m1 As Double = S.D / S.tP
                 Dim lamdar As Double = 0.11 * S.E / S.Fy

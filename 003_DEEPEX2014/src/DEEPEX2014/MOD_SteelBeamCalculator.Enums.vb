@@ -8,10 +8,10 @@ Partial Module MOD_SteelBeamCalculator
         ClassThree = 3
         ClassFour = 4
     End Enum
-    ' SteelBeam.Type codes (0 I-section, 1 pipe, 2 hollow, 3 channel; tee 7 as Beam_Type has it);
-    ' kinds the catalogue writes no code for take numbers of their own above 9.
+    ' SteelBeam.Type codes (0 I-section, 1 pipe, 2 hollow, 3 channel, 5 solid round bar; tee 7 as Beam_Type
+    ' has it); kinds the catalogue writes no code for take numbers of their own above 9.
     Public Enum SteelShape
-        Solid_Round_Bar = 10
+        Solid_Round_Bar = 5
         Rectangular_Tube = 2
         I_Beam_Single = 0
         I_Beam_Double = 11

@@ -24,9 +24,9 @@ Partial Module MOD_SteelBeams
         tPipe = 1
         tIpe = 0
     End Enum
-    ' SteelBeam.Type: the round bar has no catalogue code (a number above 9).
+    ' SteelBeam.Type code of the solid round bar (5, SteelBeam_Type_SolidPipe).
     Public Enum Preset
-        ROUND_BAR = 10
+        ROUND_BAR = 5
     End Enum
     ' SteelBeam.Type codes (tee 7 as Beam_Type has it).
     Public Enum E_SteelSection
