@@ -272,7 +272,7 @@ Public Class FootingAndSlopeTests
     End Sub
 
     <Fact>
-    Public Sub SideViewCutThroughAFootingCornerBuildsItsPath()
+    Public Sub SideViewCutThroughAFootingCornerLeavesAnEmptyPathWithoutError()
         ' Square 2 x 2 turned 45 deg, cut at the height of its top corner: a single crossing.
         Dim F As New MOD_Footings.Footing(False)
         F.Shape = ShapeEnum.Rectilinear : F.Bx = 2 : F.By = 2 : F.THETA = 45 : F.T = 1 : F.z = {0.0}

@@ -120,7 +120,7 @@ Partial Module MOD_DesignSections
         Try
 LOOP0:
             jj = M.Count - 1
-            For i = jj To 0 Step -1
+            For i = 0 To jj
                 Select Case M(i).MatType
                     Case Is = clsMaterialType.enmSteel
                         ii = MSindex.GetUpperBound(0)
@@ -157,9 +157,9 @@ LOOP0:
                 End Select
                 'If we get here the material was not found. So delete the material change
                 MaterialChange.DeleteChange(M, i)
-                ' The scan runs from the last entry down, so a removal does not shift the entries
-                ' still to visit.
-                GoTo NextI
+                ' The For bound jj was fixed on entry, so after a removal the scan restarts from
+                ' the first entry with the new count instead of continuing with shifted positions.
+                GoTo LOOP0
 NextI:
             Next i
         Catch ex As Exception

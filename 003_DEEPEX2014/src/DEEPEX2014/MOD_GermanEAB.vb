@@ -601,8 +601,8 @@ Public Class EABmethods
         If iSF < 0 Then Exit Sub
 
         m = LSUP.Count - 1
-        ' With four supports the lower point is the second-to-last support (position 2). The
-        ' soldier pile case uses position 3.
+        ' With four supports the lower point is the second-to-last support (position 2), as in the
+        ' soldier pile case.
         If LSUP.Count = 4 Then m = 2
         Dim SPTB_Z As Double = DS.Supports(LSUP(m)).Z
 

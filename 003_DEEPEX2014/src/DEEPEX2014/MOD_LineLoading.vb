@@ -150,8 +150,8 @@ Public Module MOD_LineLoading
                 .q1 = 1.0
                 .q2 = 1.0
             End With
-            ' The new stage is overwritten by a copy of the stage before it, so the q1 and q2
-            ' values of 1.0 set above do not survive.
+            ' Except for the first stage, the new stage is overwritten by a copy of the stage before
+            ' it, so the q1 and q2 values of 1.0 set above do not survive.
             Load.Add(L1)
             If Load.Count > 1 Then
                 Dim i1 = Load.Count - 1 - 1

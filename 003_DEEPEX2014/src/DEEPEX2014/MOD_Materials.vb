@@ -2644,7 +2644,6 @@ NewScan:
                             Next
                     End Select
                     DeleteChange(M, i)
-                    GoTo StageDone
 StageDone:
                 Next
             Catch ex As Exception

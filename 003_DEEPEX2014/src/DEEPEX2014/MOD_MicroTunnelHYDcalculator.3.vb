@@ -99,7 +99,7 @@ Partial Module MOD_MicroTunnelHYDcalculator
 
                     Dim V1 As Double = DelftEquation(SL, So, MyI, G, ConvertSoil, Ro, Rpmax, u)
                     Dim V2 As Double = DelftEquationPmax2(SL, So, MyI, G, ConvertSoil, Ro, Rpmax, u)
-                    ' V3 is pore pressure plus So plus converted cohesion. The largest of the
+                    ' V3 is pore pressure plus So plus cohesion (converted when ConvertSoil). The largest of the
                     ' three estimates governs.
                     Dim V3 As Double = u + So + If(ConvertSoil, SL.c * MyI.ConvC, SL.c)
                     PmaxFromEquation = Math.Max(V1, V2)
