@@ -306,8 +306,8 @@ Partial Module MOD_NewDrawingFunctions
                     x1 = Math.Max(MySP.LuV, 1) * ScaleX
                     x2 = Math.Max(MySP.LuH, 1) * ScaleX
                 Else
-                    x1 = -MySP.LuV * ScaleX
-                    x2 = -MySP.LuH * ScaleX
+                    x1 = -Math.Max(MySP.LuV, 1) * ScaleX
+                    x2 = -Math.Max(MySP.LuH, 1) * ScaleX
                 End If
                 Dim y1, y2, y3, y4 As Single
                 y1 = HF - 6

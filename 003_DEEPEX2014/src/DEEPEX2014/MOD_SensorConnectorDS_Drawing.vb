@@ -444,6 +444,7 @@ Module MOD_SensorConnectorDS_Drawing
             g1.Clear(Color.White)
             g1.DrawImage(iiA, 0, 0)
             g1.DrawRectangle(Pens.Violet, 0, 0, WidthI, HeightI)
+            g1.Dispose() : iiA.Dispose()
             Return bmp2
         End Function
 
@@ -570,6 +571,7 @@ Module MOD_SensorConnectorDS_Drawing
             g1.Clear(Color.White)
             g1.DrawImage(iiA, 0, 0)
             g1.DrawRectangle(Pens.Violet, 0, 0, WidthI, HeightI)
+            g1.Dispose() : iiA.Dispose()
             Return bmp2
         End Function
 
