@@ -378,7 +378,7 @@ Namespace DEEPEX2014
                     Case LoadType_AS1170_ROOFS_CONCENTRATED_OTHER
                         Return "LL_RCO"
                     Case LoadType_AS1170_ROOFS_CONCENTRATED_BALLUSTRADES
-                        Return "LL_RFB"
+                        Return "LL_RCB"
                     Case LoadType_AS1170_LONG_TERM_MACHINE_TARE_WEIGHT
                         Return "LL_MTW"
 
