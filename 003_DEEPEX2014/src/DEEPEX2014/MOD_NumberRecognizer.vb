@@ -1,5 +1,6 @@
 Imports System
 Imports System.Speech
+Imports System.Globalization
 
 Namespace DEEPEX2014
 Module MOD_NumberRecognizer
@@ -109,7 +110,7 @@ Module MOD_NumberRecognizer
             MyNumber = New NumberRecognitionItem(Nam, Type_Number, 30, 1)
             AddToItems(MyNumber)
 
-            Nam = "fourty"
+            Nam = "forty"
             MyNumber = New NumberRecognitionItem(Nam, Type_Number, 40, 1)
             AddToItems(MyNumber)
 
@@ -300,7 +301,8 @@ Module MOD_NumberRecognizer
         End Function
         ''' <summary>
         ''' Combines dictionary indexes into one value. Each Number word starts a new term and each
-        ''' Order word multiplies only the latest term, then all terms are summed. For example, "two
+        ''' Order word merges the trailing terms smaller than itself into one term and multiplies it,
+        ''' then all terms are summed. For example, "two
         ''' hundred fifty" gives [200, 50] = 250, and "three thousand four hundred" gives [3000,
         ''' 400] = 3400.
         ''' </summary>
@@ -344,8 +346,13 @@ Module MOD_NumberRecognizer
                         Next
                         GoTo finished
                     Case Type_Order
-                        ' Scales only the most recent term, which is why "hundred" binds to the
-                        ' word just before it.
+                        ' Merges the trailing terms smaller than this order and scales the result,
+                        ' so "twenty five thousand" gives 25000.
+                        Do While jDouble > 0 AndAlso myNList(jDouble) < BasicItems(MyL(j)).Order AndAlso myNList(jDouble - 1) < BasicItems(MyL(j)).Order
+                            myNList(jDouble - 1) += myNList(jDouble)
+                            myNList.RemoveAt(jDouble)
+                            jDouble -= 1
+                        Loop
                         myNList(jDouble) *= BasicItems(MyL(j)).Order
                     Case Type_Number
                         myNList.Add(BasicItems(MyL(j)).Value)
@@ -362,7 +369,7 @@ finished:
                 ' The sign applies to the whole part and to the fraction, so "minus two point
                 ' five" gives -2 + -0.5 = -2.5.
                 myNumber *= sig
-                If Double.TryParse(mydec, PossibleDecimal) Then myNumber += PossibleDecimal * sig
+                If Double.TryParse(mydec, NumberStyles.Float, CultureInfo.InvariantCulture, PossibleDecimal) Then myNumber += PossibleDecimal * sig
             End If
             Return myNumber
         End Function
