@@ -35,7 +35,7 @@ Module MOD_OpenElevationImport
             '  For Current Distro Http://api.open-elevation.com/api 
 
             Dim Client As New WebClient
-            Dim url As String = "https://api.open-elevation.com/api/v1/lookup?locations=" & Latitude & "," & Longitude
+            Dim url As String = "https://api.open-elevation.com/api/v1/lookup?locations=" & Latitude.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & Longitude.ToString(System.Globalization.CultureInfo.InvariantCulture)
             Dim res = Client.DownloadString(url)
 
             Dim ResPack = JsonConvert.DeserializeObject(res)
@@ -70,7 +70,7 @@ Module MOD_OpenElevationImport
                 For x As Double = longitude To longitude2 Step dx
 
                     Dim url As String
-                    url = "https://api.open-elevation.com/api/v1/lookup?locations=" & y & "," & x
+                    url = "https://api.open-elevation.com/api/v1/lookup?locations=" & y.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & x.ToString(System.Globalization.CultureInfo.InvariantCulture)
 
                     Dim res = Client.DownloadString(url)
 
@@ -130,7 +130,7 @@ Module MOD_OpenElevationImport
                     ' The link starts as Nothing, so the first chunk has no URL prefix; the check
                     ' after the loop adds it. Each point ends with a pipe, which is cut off before
                     ' sending.
-                    link &= Math.Round(y, 7) & "," & Math.Round(x, 7) & "|"
+                    link &= Math.Round(y, 7).ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & Math.Round(x, 7).ToString(System.Globalization.CultureInfo.InvariantCulture) & "|"
 
                     ' Up to 75 points go in one request. After each full chunk, the next link
                     ' starts with the prefix already in place.
@@ -251,7 +251,7 @@ Module MOD_OpenElevationImport
             For Each pt As sTopoPoint In ToWGSpoints
                 linkcounter += 1
 
-                link &= Math.Round(pt.Y, 7) & "," & Math.Round(pt.X, 7) & "|"
+                link &= Math.Round(pt.Y, 7).ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & Math.Round(pt.X, 7).ToString(System.Globalization.CultureInfo.InvariantCulture) & "|"
 
                 If linkcounter = 75 Then
                     linkcounter = 0
@@ -303,7 +303,7 @@ Module MOD_OpenElevationImport
                         GridPoints.Add(New_pp)
                     Next
                 Catch exc As Exception
-                    Continue For
+                    Throw
                 End Try
             Next
 
@@ -352,7 +352,7 @@ Module MOD_OpenElevationImport
             For Each pt As sTopoPoint In ToWGSpoints
                 linkcounter += 1
 
-                link &= Math.Round(pt.Y, 7) & "," & Math.Round(pt.X, 7) & "|"
+                link &= Math.Round(pt.Y, 7).ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & Math.Round(pt.X, 7).ToString(System.Globalization.CultureInfo.InvariantCulture) & "|"
 
                 If linkcounter = 75 Then
                     linkcounter = 0
@@ -408,7 +408,7 @@ Module MOD_OpenElevationImport
 
                     Next
                 Catch exc As Exception
-                    Continue For
+                    Throw
                 End Try
             Next
             Return GridPoints
@@ -425,7 +425,7 @@ Module MOD_OpenElevationImport
             For x As Double = latitude To latitude2 Step Step_Value
                 For y As Double = longitude To longitude2 Step Step_Value
                     Dim url As String
-                    url = "https://api.open-elevation.com/api/v1/lookup?locations=" & x & "," & y
+                    url = "https://api.open-elevation.com/api/v1/lookup?locations=" & x.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & y.ToString(System.Globalization.CultureInfo.InvariantCulture)
                     Dim res = Client.DownloadString(url)
                     Dim ResPack = JsonConvert.DeserializeObject(res)
                     Dim elevation As Double = Val(ResPack.Last.Last.Last.Last.Last)
