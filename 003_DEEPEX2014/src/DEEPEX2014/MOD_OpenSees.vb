@@ -82,6 +82,7 @@ Partial Module MOD_OpenSees
             End If
             'Water lines
             Dim waterOut As String = ExportWater(Side, DS.Staging(0).S)
+            OUT = OUT & waterOut
             OUT &= "END: LINES" & VbNewLine
             'Single lines (anchors)
             If DS.Supports.Count <> 0 Then
@@ -107,7 +108,7 @@ Partial Module MOD_OpenSees
                 OUT = OUT & ExportWallSide(DS.Staging(0).Wres, DS.Staging(0).S(0), Side, DS.ProjectInfo, mesh)
                 OUT &= "END: LEFT_BOUNDARY" & VbNewLine
                 OUT &= "START: RIGHT_BOUNDARY" & VbNewLine
-                OUT = OUT & ExportStagesBoundary(DS.Staging(0).S, -1, True, DS.ProjectInfo, mesh)
+                OUT = OUT & ExportStagesBoundary(DS.Staging(0).S, Side, False, DS.ProjectInfo, mesh)
                 OUT &= "END: RIGHT_BOUNDARY" & VbNewLine
             End If
             Return OUT
@@ -194,8 +195,8 @@ Partial Module MOD_OpenSees
             Else
                 ' The angle is stored in degrees and converted to radians for Cos and Sin.
                 Dim p1x As Double = SP.X - SP.Lfree * Math.Cos(SP.Angle * Math.PI / 180)
-                Dim p1z As Double = SP.X - (SP.Lfree + SP.Lfix) * Math.Sin(SP.Angle * Math.PI / 180)
-                Dim p2x As Double = SP.Z - SP.Lfree * Math.Cos(SP.Angle * Math.PI / 180)
+                Dim p1z As Double = SP.Z - SP.Lfree * Math.Sin(SP.Angle * Math.PI / 180)
+                Dim p2x As Double = SP.X - (SP.Lfree + SP.Lfix) * Math.Cos(SP.Angle * Math.PI / 180)
                 Dim p2z As Double = SP.Z - (SP.Lfree + SP.Lfix) * Math.Sin(SP.Angle * Math.PI / 180)
                 ' Both x values come first and then both z values, not one point after another.
                 Return p1x & " " & p2x & " " & p1z & " " & p2z & VbNewLine
@@ -224,9 +225,9 @@ Partial Module MOD_OpenSees
                     x2 = ST.SurfaceL(y).X
                     z = W.Z
                 Else
-                    y = ST.SurfaceL.GetUpperBound(0)
-                    x1 = ST.SurfaceL(0).X
-                    x2 = ST.SurfaceL(y).X
+                    y = ST.SurfaceR.GetUpperBound(0)
+                    x1 = ST.SurfaceR(0).X
+                    x2 = ST.SurfaceR(y).X
                     z = W.Zexc
                 End If
                 Return x1 & " " & z & " " & x2 & " " & z
