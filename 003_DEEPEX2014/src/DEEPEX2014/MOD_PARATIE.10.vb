@@ -298,6 +298,7 @@ Partial Module MOD_PARATIE
                 For nw = 1 To W.WpresL.GetUpperBound(0)
                     If W.WpresR(nw, MyN) > 0 And W.WpresR(nw - 1, MyN) = 0 Then
                         OUT &= "UTAB " & Wname & " D " & Math.Round(rightgwt, 5) & " " & Math.Round(0, 5) & vbCrLf
+                        Exit For
                     End If
                 Next
             End If
@@ -333,6 +334,7 @@ Partial Module MOD_PARATIE
                 For nw = 1 To W.WpresL.GetUpperBound(0)
                     If W.WpresR(nw, MyN) > 0 And W.WpresR(nw - 1, MyN) = 0 Then
                         OUT &= "UTAB " & Wname & " U " & Math.Round(rightgwt, 5) & " " & Math.Round(0, 5) & vbCrLf
+                        Exit For
                     End If
                 Next
             End If
