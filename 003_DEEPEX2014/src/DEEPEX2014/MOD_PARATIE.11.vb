@@ -456,7 +456,7 @@ Partial Module MOD_PARATIE
                     Dim Kz As Double = MySoils(MyB.MyLayers(i).LayerIndx).Kz
 
                     'active
-                    If PAR_UDPL_COMMANDS_DIFF(i, MyN - MyN, MyN, MyKAU, MyKPU, MyCU, MyFRU) Then
+                    If PAR_UDPL_COMMANDS_DIFF(i, MyN - 1, MyN, MyKAU, MyKPU, MyCU, MyFRU) Then
                         myCommand = myCommand & PAR_GEN_UDPL_COMMAND(LayerBaseDes & i, MyCU(i, MyN), MyFRU(i, MyN), MyKAU(i, MyN), MyKPU(i, MyN), 1, Kz, Kz, 1)
                     End If
 
@@ -483,10 +483,10 @@ Partial Module MOD_PARATIE
 
         Dim r_comment As String
 
-        ' Doubles are turned into text with the current culture's number format. Example: LNAME
+        ' Doubles are turned into text with the invariant culture's number format. Example: LNAME
         ' "L3", COHE 12.3456789, FRIC 30, KA 0.33333333, KP 3, STIFAC 1, PERM 0.00001, FLAG 1
         ' gives "UPDL L3 12.345679 30 0.333333 3 1 1E-05 1E-05 1".
-        r_comment = "UPDL " & LNAME & " " & Math.Round(COHE, 6) & " " & Math.Round(FRIC, 6) & " " & Math.Round(KA, 6) & " " & Math.Round(KP, 6) & " " & STIFAC & " " & Math.Round(PERM, 8) & " " & Math.Round(INSIDE_PERM, 8) & " " & FLAG & vbCrLf
+        r_comment = "UPDL " & LNAME & " " & Math.Round(COHE, 6).ToString(System.Globalization.CultureInfo.InvariantCulture) & " " & Math.Round(FRIC, 6).ToString(System.Globalization.CultureInfo.InvariantCulture) & " " & Math.Round(KA, 6).ToString(System.Globalization.CultureInfo.InvariantCulture) & " " & Math.Round(KP, 6).ToString(System.Globalization.CultureInfo.InvariantCulture) & " " & STIFAC.ToString(System.Globalization.CultureInfo.InvariantCulture) & " " & Math.Round(PERM, 8).ToString(System.Globalization.CultureInfo.InvariantCulture) & " " & Math.Round(INSIDE_PERM, 8).ToString(System.Globalization.CultureInfo.InvariantCulture) & " " & FLAG & vbCrLf
         Return r_comment
 
     End Function
