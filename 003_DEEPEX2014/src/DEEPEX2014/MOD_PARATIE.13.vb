@@ -180,7 +180,7 @@ nextprint:
         mycmd += "*" & vbCrLf
         mycmd += "soil UHLeft LeftWall -40 0 1 0" & vbCrLf
         mycmd += "soil DHLeft LeftWall -40 0 2 180" & vbCrLf
-        mycmd += "*"
+        mycmd += "*" & vbCrLf
         ' Each prescribe line has the form wall, depth, direction, value, REL/ABS, first stage,
         ' last stage, the same layout PAR_ADD_PRESCRIBED writes.
         mycmd += "prescribe LeftWall 0 1 0 REL 3 10" & vbCrLf
@@ -262,7 +262,7 @@ nextprint:
         mycmd += "*" & vbCrLf
         mycmd += "step 10 :  excv at -22.5, prop at -20" & vbCrLf
         mycmd += "setwall LeftWall" & vbCrLf
-        mycmd += "geom 0 - 22.5" & vbCrLf
+        mycmd += "geom 0 -22.5" & vbCrLf
         mycmd += "water -2.5 20" & vbCrLf
         mycmd += "endstep" & vbCrLf
         mycmd += "*" & vbCrLf
