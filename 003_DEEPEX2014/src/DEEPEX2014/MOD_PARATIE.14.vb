@@ -209,8 +209,8 @@ Partial Module MOD_PARATIE
                     ' The absolute horizontal distance keeps the sign of the angle tied to the
                     ' height difference alone, so a rising surface gives a positive angle on
                     ' either side.
-                    dA = Math.Atan((ydA - yh) / Math.Abs(xdA - xdepth)) * Math.PI / 180.0#
-                    dB = Math.Atan((ydB - yh) / Math.Abs(xdB - xdepth)) * Math.PI / 180.0#
+                    dA = Math.Atan((ydA - yh) / Math.Abs(xdA - xdepth)) * 180.0# / Math.PI
+                    dB = Math.Atan((ydB - yh) / Math.Abs(xdB - xdepth)) * 180.0# / Math.PI
                     MyDr = (dA + dB) / 2
                 End If
 
@@ -228,8 +228,8 @@ Partial Module MOD_PARATIE
                     ydA = Y_Surface(MyN, xdA, ST, MyWi, P3, False)
                     xdB = ST.SurfaceR(0).X + (ydelta)  'new
                     ydB = Y_Surface(MyN, xdB, ST, MyWi, P3, False)     'new
-                    dA = Math.Atan((ydA - yh) / Math.Abs(xdA - xdepth)) * Math.PI / 180.0#
-                    dB = Math.Atan((ydB - yh) / Math.Abs(xdB - xdepth)) * Math.PI / 180.0#
+                    dA = Math.Atan((ydA - yh) / Math.Abs(xdA - xdepth)) * 180.0# / Math.PI
+                    dB = Math.Atan((ydB - yh) / Math.Abs(xdB - xdepth)) * 180.0# / Math.PI
                     MyDF0 = (dA + dB) / 2
                 End If
             Else
@@ -246,8 +246,8 @@ Partial Module MOD_PARATIE
                     ydA = Y_Surface(MyN, xdA, ST, MyWi, P3, False)
                     xdB = ST.SurfaceL(ST.SurfaceL.GetUpperBound(0)).X - (ydelta)  'new
                     ydB = Y_Surface(MyN, xdB, ST, MyWi, P3, False)     'new
-                    dA = Math.Atan((ydA - yh) / Math.Abs(xdA - xdepth)) * Math.PI / 180.0#
-                    dB = Math.Atan((ydB - yh) / Math.Abs(xdB - xdepth)) * Math.PI / 180.0#
+                    dA = Math.Atan((ydA - yh) / Math.Abs(xdA - xdepth)) * 180.0# / Math.PI
+                    dB = Math.Atan((ydB - yh) / Math.Abs(xdB - xdepth)) * 180.0# / Math.PI
                     MyDF0 = (dA + dB) / 2
                 End If
 
@@ -264,8 +264,8 @@ Partial Module MOD_PARATIE
                     ydA = Y_Surface(MyN, xdA, ST, MyWi, P3, False)
                     xdB = ST.SurfaceR(0).X + (ydelta)  'new
                     ydB = Y_Surface(MyN, xdB, ST, MyWi, P3, False)     'new
-                    dA = Math.Atan((ydA - yh) / Math.Abs(xdA - xdepth)) * Math.PI / 180.0#
-                    dB = Math.Atan((ydB - yh) / Math.Abs(xdB - xdepth)) * Math.PI / 180.0#
+                    dA = Math.Atan((ydA - yh) / Math.Abs(xdA - xdepth)) * 180.0# / Math.PI
+                    dB = Math.Atan((ydB - yh) / Math.Abs(xdB - xdepth)) * 180.0# / Math.PI
                     MyDr = (dA + dB) / 2
                 End If
 
@@ -418,8 +418,8 @@ Partial Module MOD_PARATIE
                     ydA = Y_Surface(MyN, xdA, ST, MyWi, P3, False)
                     xdB = ST.SurfaceL(ST.SurfaceL.GetUpperBound(0)).X - (ydelta)  'new
                     ydB = Y_Surface(MyN, xdB, ST, MyWi, P3, False)     'new
-                    dA = Math.Atan((ydA - yh) / Math.Abs(xdA - xdepth)) * Math.PI / 180.0#
-                    dB = Math.Atan((ydB - yh) / Math.Abs(xdB - xdepth)) * Math.PI / 180.0#
+                    dA = Math.Atan((ydA - yh) / Math.Abs(xdA - xdepth)) * 180.0# / Math.PI
+                    dB = Math.Atan((ydB - yh) / Math.Abs(xdB - xdepth)) * 180.0# / Math.PI
                     MyDr = (dA + dB) / 2
                 End If
 
@@ -436,8 +436,8 @@ Partial Module MOD_PARATIE
                     ydA = Y_Surface(MyN, xdA, ST, MyWi, P3, False)
                     xdB = ST.SurfaceR(0).X + (ydelta)  'new
                     ydB = Y_Surface(MyN, xdB, ST, MyWi, P3, False)     'new
-                    dA = Math.Atan((ydA - yh) / Math.Abs(xdA - xdepth)) * Math.PI / 180.0#
-                    dB = Math.Atan((ydB - yh) / Math.Abs(xdB - xdepth)) * Math.PI / 180.0#
+                    dA = Math.Atan((ydA - yh) / Math.Abs(xdA - xdepth)) * 180.0# / Math.PI
+                    dB = Math.Atan((ydB - yh) / Math.Abs(xdB - xdepth)) * 180.0# / Math.PI
                     MyDF0 = (dA + dB) / 2
                 End If
             Else
@@ -454,8 +454,8 @@ Partial Module MOD_PARATIE
                     ydA = Y_Surface(MyN, xdA, ST, MyWi, P3, False)
                     xdB = ST.SurfaceL(ST.SurfaceL.GetUpperBound(0)).X - (ydelta)  'new
                     ydB = Y_Surface(MyN, xdB, ST, MyWi, P3, False)
-                    dA = Math.Atan((ydA - yh) / Math.Abs(xdA - xdepth)) * Math.PI / 180.0#
-                    dB = Math.Atan((ydB - yh) / Math.Abs(xdB - xdepth)) * Math.PI / 180.0#
+                    dA = Math.Atan((ydA - yh) / Math.Abs(xdA - xdepth)) * 180.0# / Math.PI
+                    dB = Math.Atan((ydB - yh) / Math.Abs(xdB - xdepth)) * 180.0# / Math.PI
                     MyDF0 = (dA + dB) / 2
                 End If
 
@@ -470,8 +470,8 @@ Partial Module MOD_PARATIE
                     ydA = Y_Surface(MyN, xdA, ST, MyWi, P3, False)
                     xdB = ST.SurfaceR(0).X + (ydelta)  'new
                     ydB = Y_Surface(MyN, xdB, ST, MyWi, P3, False)     'new
-                    dA = Math.Atan((ydA - yh) / Math.Abs(xdA - xdepth)) * Math.PI / 180.0#
-                    dB = Math.Atan((ydB - yh) / Math.Abs(xdB - xdepth)) * Math.PI / 180.0#
+                    dA = Math.Atan((ydA - yh) / Math.Abs(xdA - xdepth)) * 180.0# / Math.PI
+                    dB = Math.Atan((ydB - yh) / Math.Abs(xdB - xdepth)) * 180.0# / Math.PI
                     MyDr = (dA + dB) / 2
                 End If
             End If
