@@ -229,7 +229,7 @@ Partial Module MOD_PARATIE
                         DS.Return_TempUserCode(i, SoilCodeIndex1, MyCode)
                         saf = 1
 
-                        saf = LoadFactor_StripSurcharge(i, S(j), j, DS, ST(i), MyCode, 0, TempS1, DR_side(i), MyCode.S(0).UseGlobalMultiplierInParatie, MyCode.S(0).F_DriveEarth, MySpaceS, OptRecordXML, MyXML)
+                        saf = LoadFactor_StripSurcharge(i, S(j), j, DS, ST(i), MyCode, 0, TempS2, DR_side(i), MyCode.S(0).UseGlobalMultiplierInParatie, MyCode.S(0).F_DriveEarth, MySpaceS, OptRecordXML, MyXML)
 
                         ' Pressure is the mean of the two end values times the stage load factor.
                         ' Elevation on the next line is the plain mean of the two end elevations.
@@ -624,7 +624,7 @@ Partial Module MOD_PARATIE
                                 qS = qS + S(j).Qz(1, i) * saf
                                 useThisS = True
                                 countL = countL + 1
-                                zS = ST.SurfaceL(ST.SurfaceL.GetUpperBound(0)).Y
+                                zS = zS + ST.SurfaceL(ST.SurfaceL.GetUpperBound(0)).Y
 
                             ElseIf Math.Round(S(j).x(0), 5) = Math.Round(ST.SurfaceR(0).X, 5) And Math.Round(S(j).x(1), 5) = Math.Round(ST.SurfaceR(ST.SurfaceR.GetUpperBound(0)).X, 5) Then
                                 ' ENDING_LEFT accumulates the right-side pressure and ENDING_RIGHT
@@ -632,7 +632,7 @@ Partial Module MOD_PARATIE
                                 ENDING_LEFT = ENDING_LEFT + S(j).Qz(0, i) * saf
                                 useThisS = True
                                 countR = countR + 1
-                                ENDING_RIGHT = ST.SurfaceR(0).Y
+                                ENDING_RIGHT = ENDING_RIGHT + ST.SurfaceR(0).Y
 
                             Else
                             End If
@@ -751,7 +751,7 @@ Partial Module MOD_PARATIE
                     End If
 
                     If OptionIgnoreParatieCommentsB = False Then
-                        TempS = "* Field surcharge applied " & vbCrLf & TempS1 & vbCrLf & TempS1 & TempS & vbCrLf
+                        TempS = "* Field surcharge applied " & vbCrLf & TempS1 & vbCrLf & TempS & vbCrLf
                     End If
 
                 Else
