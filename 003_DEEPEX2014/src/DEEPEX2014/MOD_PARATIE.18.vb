@@ -112,9 +112,9 @@ INIZIO:
             Next
 
         Catch ex As Exception
-            ' Any exception while building discards every command already gathered for this stage,
-            ' so the caller gets an empty string rather than a partial list.
-            tSTR = ""
+            ' Any exception while building is passed on to the caller, so a failure is not taken
+            ' for a stage with no soil changes.
+            Throw
 
         End Try
 
@@ -220,9 +220,9 @@ INIZIO:
             Next
 
         Catch ex As Exception
-            ' Any exception, including an isCLBASE without a column for some change, empties the
-            ' whole result, not just that change.
-            tSTR = ""
+            ' Any exception, including an isCLBASE without a column for some change, is passed on
+            ' to the caller.
+            Throw
 
         End Try
 
@@ -325,9 +325,9 @@ INIZIO:
             Next
 
         Catch ex As Exception
-            ' Any exception, including LINDEX being shorter than the scanned range, empties the
-            ' whole result.
-            tSTR = ""
+            ' Any exception, including LINDEX being shorter than the scanned range, is passed on
+            ' to the caller.
+            Throw
 
         End Try
 
