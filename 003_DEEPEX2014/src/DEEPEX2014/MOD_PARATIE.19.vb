@@ -303,6 +303,7 @@ Partial Module MOD_PARATIE
         MyW.ConcMatIndex = Math.Min(MyW.ConcMatIndex, MC.GetUpperBound(0))
         MyW.SteelMatIndex = Math.Min(MyW.SteelMatIndex, MST.GetUpperBound(0))
         MyW.ConcSteelIndex = Math.Min(MyW.ConcSteelIndex, RebarSteel.GetUpperBound(0))
+        MyW.TimberMatIndex = Math.Min(MyW.TimberMatIndex, MTIMB.GetUpperBound(0))
 
         If ShapeType <> 2 Then
             If MyW.WallType = 0 Then
