@@ -1,6 +1,8 @@
 Namespace DEEPEX2014
     Partial Module MOD_PARATIE
 
+        Private ReadOnly NLengineLock As New Object
+
         ''' <summary>
         ''' Runs the non-linear spring analysis for one design section and stores the results in DS.
         ''' It writes s.d and s.kbd, holds the shared solver while it runs, reads the results back,
@@ -28,7 +30,7 @@ Namespace DEEPEX2014
             Dim I As Integer
             Dim J As Integer
             Dim myTempDir As String
-            Dim r As String
+            Dim r As String = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
             Dim Qmsg As String
             Dim Wave As New General_SoilCode(0)
             Dim FoundWave As Integer = 0
@@ -264,13 +266,14 @@ Namespace DEEPEX2014
 
                 'Reserve the use of the NL engine - multiple sections may try to use it
                 Do
-                    Do While NLengineIsRunning
-                        Call wait(0.5!)
-                    Loop
-                    NLengineIsRunning = True
-                    Call wait(0.05!)
-                    If NLdesignSectionRunning < 0 Then Exit Do
-                    Call wait(0.25 + nDES / 100)
+                    SyncLock NLengineLock
+                        If Not NLengineIsRunning AndAlso NLdesignSectionRunning < 0 Then
+                            NLengineIsRunning = True
+                            NLdesignSectionRunning = nDES
+                            Exit Do
+                        End If
+                    End SyncLock
+                    Call wait(0.5!)
                 Loop
                 NLdesignSectionRunning = nDES
                 ' The wgen and solver commands name files only by MyJobName, and their output goes
@@ -380,11 +383,9 @@ Namespace DEEPEX2014
                         Case 1
                             '------------XML RESULTS----------------
                             CMDP = myTempDir & MyJobName & ".results.xml"
-                            ' Polling every 0.1 s continues until the XML file exists. The solver
-                            ' lock has already been released at this point.
-                            Do While My.Computer.FileSystem.FileExists(CMDP) = False
-                                Call wait(0.1!)
-                            Loop
+                            ' Each Shell call above waits for its program to end, so a missing XML file
+                            ' means the engine wrote no results; the Catch below reports it.
+                            If Not My.Computer.FileSystem.FileExists(CMDP) Then Throw New System.IO.FileNotFoundException("NL engine results file not found", CMDP)
                             NLxmlResultReader.ReadNLengineXMLresults(CMDP, DS)
                     End Select
 
@@ -872,14 +873,14 @@ Namespace DEEPEX2014
                         End If
 
                         NLfolder = NLfolder & myJobFile & "\Paratie\"
-                        PARATIE_RunFile = My.Computer.FileSystem.DirectoryExists(NLfolder)
-                        If Not PARATIE_RunFile Then
+                        Dim FolderExists As Boolean = My.Computer.FileSystem.DirectoryExists(NLfolder)
+                        If Not FolderExists Then
                             My.Computer.FileSystem.CreateDirectory(NLfolder)
                         End If
 
                         NLfolder = NLfolder & "DS" & nDES & "_Files\"
-                        PARATIE_RunFile = My.Computer.FileSystem.DirectoryExists(NLfolder)
-                        If Not PARATIE_RunFile Then
+                        FolderExists = My.Computer.FileSystem.DirectoryExists(NLfolder)
+                        If Not FolderExists Then
                             My.Computer.FileSystem.CreateDirectory(NLfolder)
                         Else
                             ' CopyFile does not overwrite by default, so the files of the earlier
