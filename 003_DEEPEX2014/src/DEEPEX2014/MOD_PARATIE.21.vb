@@ -505,7 +505,7 @@ esamino:
                             DS.Staging.Item(1).Wres.RES.EL(ii) = Param_YPOS(ii)
                         Next
                         'change Leftwall results data struture to do as RightWall
-                        If (jjR <> DS.Staging.Item(1).Wres.RES.EL.GetUpperBound(0)) Then
+                        If (jjR <> DS.Staging.Item(1).Wres.dx.GetUpperBound(0)) Then
                             DS.Staging.Item(1).Wres.RES.MenvN = New Double(jjR) {} 'Environmental moment for NORMAL axis  - min btw Steps
                             DS.Staging.Item(1).Wres.RES.MenvP = New Double(jjR) {} 'Environmental moment for REVERSED axs  - min btw Steps
                             DS.Staging.Item(1).Wres.RES.Mcrack = New Double(jjR) {}
@@ -532,8 +532,8 @@ esamino:
                             DS.Staging.Item(1).Wres.iHydR = New Double(jjR, DS.GetNumberOfStages) {}
                             DS.Staging.Item(1).Wres.EQI = New Double(jjR, DS.GetNumberOfStages) {}
                             DS.Staging.Item(1).Wres.EQJ = New Double(jjR, DS.GetNumberOfStages) {}
-                            DS.Staging.Item(1).Wres.EQIw = New Double(jj, DS.GetNumberOfStages) {}
-                            DS.Staging.Item(1).Wres.EQJw = New Double(jj, DS.GetNumberOfStages) {}
+                            DS.Staging.Item(1).Wres.EQIw = New Double(jjR, DS.GetNumberOfStages) {}
+                            DS.Staging.Item(1).Wres.EQJw = New Double(jjR, DS.GetNumberOfStages) {}
                             DS.Staging.Item(1).Wres.HTL = New Double(jjR, DS.GetNumberOfStages) {}
                             DS.Staging.Item(1).Wres.HTR = New Double(jjR, DS.GetNumberOfStages) {}
                             DS.Staging.Item(1).Wres.QpresI = New Double(jjR, DS.GetNumberOfStages) {}
@@ -562,18 +562,18 @@ esamino:
                             'pwell
                             DS.Staging.Item(1).Wres.RES.StressCheckV = New Double(jjR, DS.GetNumberOfStages) {}
                             'gefund
-                            DS.Staging.Item(1).Wres.RES.StressCheckM = New Double(jj, DS.GetNumberOfStages) {}
+                            DS.Staging.Item(1).Wres.RES.StressCheckM = New Double(jjR, DS.GetNumberOfStages) {}
                             'gefund STRUT
 
                             DS.Staging.Item(1).Wres.RES.STRmaxMST = New Double(DS.GetNumberOfStages) {}
                             DS.Staging.Item(1).Wres.RES.STRmaxVST = New Double(DS.GetNumberOfStages) {}
                             DS.Staging.Item(1).Wres.RES.STRmaxST = New Double(DS.GetNumberOfStages) {}
 
-                            DS.Staging.Item(1).Wres.Wnet = New Double(jj, DS.GetNumberOfStages) {}
-                            DS.Staging.Item(1).Wres.WIL = New Double(jj, DS.GetNumberOfStages) {}
-                            DS.Staging.Item(1).Wres.WJL = New Double(jj, DS.GetNumberOfStages) {}
-                            DS.Staging.Item(1).Wres.WI = New Double(jj, DS.GetNumberOfStages) {}
-                            DS.Staging.Item(1).Wres.WJ = New Double(jj, DS.GetNumberOfStages) {}
+                            DS.Staging.Item(1).Wres.Wnet = New Double(jjR, DS.GetNumberOfStages) {}
+                            DS.Staging.Item(1).Wres.WIL = New Double(jjR, DS.GetNumberOfStages) {}
+                            DS.Staging.Item(1).Wres.WJL = New Double(jjR, DS.GetNumberOfStages) {}
+                            DS.Staging.Item(1).Wres.WI = New Double(jjR, DS.GetNumberOfStages) {}
+                            DS.Staging.Item(1).Wres.WJ = New Double(jjR, DS.GetNumberOfStages) {}
                         End If
                         myString = myString
                         '/TITLE WALL Rightwall: RESULTS FOR STRUT SPR_ 9 AT STEP 13
@@ -617,20 +617,20 @@ esamino:
                             DS.Staging.Item(1).Wres.iHydR = New Double(jjR, DS.GetNumberOfStages) {}
                             DS.Staging.Item(1).Wres.EQI = New Double(jjR, DS.GetNumberOfStages) {}
                             DS.Staging.Item(1).Wres.EQJ = New Double(jjR, DS.GetNumberOfStages) {}
-                            DS.Staging.Item(1).Wres.EQIw = New Double(jj, DS.GetNumberOfStages) {}
-                            DS.Staging.Item(1).Wres.EQJw = New Double(jj, DS.GetNumberOfStages) {}
+                            DS.Staging.Item(1).Wres.EQIw = New Double(jjR, DS.GetNumberOfStages) {}
+                            DS.Staging.Item(1).Wres.EQJw = New Double(jjR, DS.GetNumberOfStages) {}
                             DS.Staging.Item(1).Wres.HTL = New Double(jjR, DS.GetNumberOfStages) {}
                             DS.Staging.Item(1).Wres.HTR = New Double(jjR, DS.GetNumberOfStages) {}
                             DS.Staging.Item(1).Wres.QpresI = New Double(jjR, DS.GetNumberOfStages) {}
                             DS.Staging.Item(1).Wres.QpresJ = New Double(jjR, DS.GetNumberOfStages) {}
                             DS.Staging.Item(1).Wres.TpresI = New Double(jjR, DS.GetNumberOfStages) {}
                             DS.Staging.Item(1).Wres.TpresJ = New Double(jjR, DS.GetNumberOfStages) {}
-                            DS.Staging.Item(1).Wres.RES.P = New Double(jj, DS.GetNumberOfStages) {}
-                            DS.Staging.Item(1).Wres.PaxialCapCompressionGEO = New Double(jj, DS.GetNumberOfStages) {}
-                            DS.Staging.Item(1).Wres.PaxialCapCompressionGEO_DES = New Double(jj, DS.GetNumberOfStages) {}
+                            DS.Staging.Item(1).Wres.RES.P = New Double(jjR, DS.GetNumberOfStages) {}
+                            DS.Staging.Item(1).Wres.PaxialCapCompressionGEO = New Double(jjR, DS.GetNumberOfStages) {}
+                            DS.Staging.Item(1).Wres.PaxialCapCompressionGEO_DES = New Double(jjR, DS.GetNumberOfStages) {}
                             'pwall
-                            DS.Staging.Item(1).Wres.PaxialCapTensionGEO = New Double(jj, DS.GetNumberOfStages) {}
-                            DS.Staging.Item(1).Wres.PaxialCapTensionGEO_DES = New Double(jj, DS.GetNumberOfStages) {}
+                            DS.Staging.Item(1).Wres.PaxialCapTensionGEO = New Double(jjR, DS.GetNumberOfStages) {}
+                            DS.Staging.Item(1).Wres.PaxialCapTensionGEO_DES = New Double(jjR, DS.GetNumberOfStages) {}
                             'pwall
                             DS.Staging.Item(1).Wres.PaxialBearingCap = New Double(DS.GetNumberOfStages) {}
                             DS.Staging.Item(1).Wres.PaxialBearingCap_DES = New Double(DS.GetNumberOfStages) {}
@@ -647,17 +647,17 @@ esamino:
                             'pwall
                             DS.Staging.Item(1).Wres.RES.StressCheckV = New Double(jjR, DS.GetNumberOfStages) {}
                             'gefund
-                            DS.Staging.Item(1).Wres.RES.StressCheckM = New Double(jj, DS.GetNumberOfStages) {}
+                            DS.Staging.Item(1).Wres.RES.StressCheckM = New Double(jjR, DS.GetNumberOfStages) {}
                             'gefund STRUT
 
                             DS.Staging.Item(1).Wres.RES.STRmaxMST = New Double(DS.GetNumberOfStages) {}
                             DS.Staging.Item(1).Wres.RES.STRmaxVST = New Double(DS.GetNumberOfStages) {}
 
-                            DS.Staging.Item(1).Wres.Wnet = New Double(jj, DS.GetNumberOfStages) {}
-                            DS.Staging.Item(1).Wres.WIL = New Double(jj, DS.GetNumberOfStages) {}
-                            DS.Staging.Item(1).Wres.WJL = New Double(jj, DS.GetNumberOfStages) {}
-                            DS.Staging.Item(1).Wres.WI = New Double(jj, DS.GetNumberOfStages) {}
-                            DS.Staging.Item(1).Wres.WJ = New Double(jj, DS.GetNumberOfStages) {}
+                            DS.Staging.Item(1).Wres.Wnet = New Double(jjR, DS.GetNumberOfStages) {}
+                            DS.Staging.Item(1).Wres.WIL = New Double(jjR, DS.GetNumberOfStages) {}
+                            DS.Staging.Item(1).Wres.WJL = New Double(jjR, DS.GetNumberOfStages) {}
+                            DS.Staging.Item(1).Wres.WI = New Double(jjR, DS.GetNumberOfStages) {}
+                            DS.Staging.Item(1).Wres.WJ = New Double(jjR, DS.GetNumberOfStages) {}
                         End If
                         myString = myString
                         For ii = 0 To DS.Staging.Item(1).Wres.RES.EL.GetUpperBound(0)
