@@ -34,7 +34,7 @@ Partial Module MOD_PARATIE
             x = S.IndexOf(vbNewLine, nS)
             T = S.Substring(nS, x - nS)
             If T = "\END" Then
-                nS = nS + 2
+                nS = x + 2
                 Exit Do
             End If
             u = u + 1
@@ -86,7 +86,7 @@ Loop2:
                 End If
                 x = S.IndexOf(" ", nS)
                 T = S.Substring(nS, x - nS)
-                If Redim2 Then PAR3(u) = CDbl(T)
+                If Redim3 Then PAR3(u) = CDbl(T)
                 nS = x + 1
                 If nPARAM = 3 Then GoTo L1
 Loop3:
@@ -97,7 +97,7 @@ Loop3:
                 End If
                 x = S.IndexOf(" ", nS)
                 T = S.Substring(nS, x - nS)
-                If Redim2 Then PAR4(u) = CDbl(T)
+                If Redim4 Then PAR4(u) = CDbl(T)
                 nS = x + 1
                 If nPARAM = 4 Then GoTo L1
 Loop4:
@@ -108,7 +108,7 @@ Loop4:
                 End If
                 x = S.IndexOf(" ", nS)
                 T = S.Substring(nS, x - nS)
-                If Redim2 Then PAR5(u) = CDbl(T)
+                If Redim5 Then PAR5(u) = CDbl(T)
                 nS = x + 1
                 If nPARAM = 5 Then GoTo L1
 Loop5:
@@ -119,7 +119,7 @@ Loop5:
                 End If
                 x = S.IndexOf(" ", nS)
                 T = S.Substring(nS, x - nS)
-                If Redim2 Then PAR6(u) = CDbl(T)
+                If Redim6 Then PAR6(u) = CDbl(T)
                 nS = x + 1
                 If nPARAM = 6 Then GoTo L1
 Loop6:
@@ -130,7 +130,7 @@ Loop6:
                 End If
                 x = S.IndexOf(" ", nS)
                 T = S.Substring(nS, x - nS)
-                If Redim2 Then PAR7(u) = CDbl(T)
+                If Redim7 Then PAR7(u) = CDbl(T)
                 nS = x + 1
                 If nPARAM = 7 Then GoTo L1
 Loop7:
@@ -141,7 +141,7 @@ Loop7:
                 End If
                 x = S.IndexOf(" ", nS)
                 T = S.Substring(nS, x - nS)
-                If Redim2 Then PAR8(u) = CDbl(T)
+                If Redim8 Then PAR8(u) = CDbl(T)
                 nS = x + 1
             End If
 L1:
@@ -373,9 +373,9 @@ L1:
                         If SL(i).AppliedWall <> AppliedToWall.BOTH Then
                             Select Case SL(i).AppliedWall
                                 Case AppliedToWall.LeftWall_ONLY
-                                    x = x & " LW"
+                                    x = x.Insert(x.Length - vbNewLine.Length, " LW")
                                 Case AppliedToWall.RightWall_ONLY
-                                    x = x & " RW"
+                                    x = x.Insert(x.Length - vbNewLine.Length, " RW")
                             End Select
                         End If
                     End If
@@ -479,9 +479,9 @@ L1:
                         If SL.AppliedWall <> AppliedToWall.BOTH Then
                             Select Case SL.AppliedWall
                                 Case AppliedToWall.LeftWall_ONLY
-                                    x = x & " LW"
+                                    x = x.Insert(x.Length - vbNewLine.Length, " LW")
                                 Case AppliedToWall.RightWall_ONLY
-                                    x = x & " RW"
+                                    x = x.Insert(x.Length - vbNewLine.Length, " RW")
                             End Select
                         End If
                     End If
