@@ -308,7 +308,6 @@ Partial Module MOD_PARATIE
 
                         tempCodeString = MySpaceS & "*User Soil Code Used: " & UserSoilCodes(SoilCodeIndex1).Name & ", Case:" & UserSoilCodes(SoilCodeIndex1).S(0).Name & vbNewLine
                         tempCodeString = tempCodeString & MySpaceS & "*FS_Su = " & GAMMAGB & ", FS_DriveEarth= " & Resist_DRIVE_EARTH & ", FS_gStab= " & FS_gSTAB & ", FS_RES= " & ResistRES & vbNewLine
-                        tempCodeString = tempCodeString & MySpaceS & "*FS_Su = " & GAMMAGB & ", FS_DriveEarth= " & Resist_DRIVE_EARTH & ", FS_gStab= " & FS_gSTAB & ", FS_RES= " & ResistRES & vbNewLine
                         tempCodeString = tempCodeString & MySpaceS & "*FS_LoadVar = " & FS_LV & ", FS_LoadPerm= " & FS_LP & ", FS Seismic= " & FS_EQ & ", FS_AnchPerm= " & FS_ANCH_P & ", FS_AnchTemp= " & FS_ANCH_T & vbNewLine
                         If UseStandardizedMethod = True Then
                             tempCodeString = tempCodeString & MySpaceS & "*Final wall & support results to be multiplied by FS_DriveEarth Code= " & Math.Round(UserSoilCodes(SoilCodeIndex1).S(0).F_DriveEarth, 3) & vbNewLine
@@ -342,7 +341,7 @@ Partial Module MOD_PARATIE
 
                     If MySoils.Item(iCurrIND).IsUndrained = True Then
                         IsUndrained = True
-                        If StageCode_Use = True And MySoils.Item(iCurrIND).UseInVariation = True And ST.UseMultipleCodes = False Then 'sets analyses for direct cases
+                        If StageCode_Use = True And MySoils.Item(iCurrIND).UseInVariation = True And STcodes.UseMultipleCodes = False Then 'sets analyses for direct cases
                             UseCodeForLayer = True
                             ResistFR = SoilCodes(SoilCodeIndex).S(SoilCodeCaseIndex).F_Fr
                             GAMMAGB = SoilCodes(SoilCodeIndex).S(SoilCodeCaseIndex).F_Su
@@ -804,7 +803,7 @@ CohesionlessAnalysis:
                                 KP1 = Caquot_Kp(MyFRU, 0, 0, False, True)
                             Case Else
                                 K4 = GetKpString("Butee_", MyFRU, 0, 0, 0, 0, True)
-                                KP1 = Kp_ButteeTable(MyFRU, 0, KPB1, False, True)
+                                KP1 = Kp_ButteeTable(0, 0, MyFRU, False, True)
                         End Select
                     End If
                 End If
@@ -969,7 +968,7 @@ CohesionlessAnalysis:
                                     KP1 = Caquot_Kp(MyFRU, 0, 0, False, True)
                                 Case Else
                                     K4 = GetKpString("Butee_", MyFRU, 0, 0, 0, 0, True)
-                                    KP1 = Kp_ButteeTable(MyFRU, 0, KPB1, False, True)
+                                    KP1 = Kp_ButteeTable(0, 0, MyFRU, False, True)
                             End Select
                         End If
 
