@@ -841,9 +841,9 @@ label_conventional:
             ' = 0.3333.
             KaBase = (1.0 - Sin(MytanphiBase * PI / 180.0)) / (1.0 + Sin(MytanphiBase * PI / 180.0))
 
-            ' Rankine applies only with no active wall friction and an exactly flat driving
-            ' surface. MyFRU and MyFRD are equal at this point.
-            If STcodes.UseWallFRA = False And (AlphaDriving = 0.0) Then
+            ' Rankine applies only with no active wall friction, an exactly flat driving
+            ' surface and a vertical driving face. MyFRU and MyFRD are equal at this point.
+            If STcodes.UseWallFRA = False And (AlphaDriving = 0.0) And driveAlphascurrent = 90 Then
                 tempSKa = MODsoils.GetKaString("Rankine_", MyFRU, 0.0, 0.0, 0.0, 0.0, True)
                 MyK = (1.0 - Sin(MyFRD * PI / 180.0)) / (1.0 + Sin(MyFRD * PI / 180.0))
             ElseIf (Not AlphaDriving = 0.0) And Mydelta = 0.0 Then
