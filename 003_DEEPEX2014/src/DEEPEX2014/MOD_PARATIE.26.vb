@@ -81,7 +81,7 @@ Partial Module MOD_PARATIE
                         temp2 = Caquot_Kp(MyFR, 0, 0, False, True)
                     Case Else
                         tempSKP1 = GetKpString("Butee_", MyFR, 0, 0, 0, 0, True)
-                        temp2 = Kp_ButteeTable(MyFR, 0, temp1, False, True)
+                        temp2 = Kp_ButteeTable(0, 0, MyFR, False, True)
                 End Select
             End If
 
@@ -195,7 +195,7 @@ Partial Module MOD_PARATIE
 
 
             For j1 = 0 To X.GetUpperBound(0) - 1
-                If Xo >= X(j1) And Xo < X(j1 + 1) Then ' this is the segment that includes X and Z
+                If (Xo >= X(j1) And Xo < X(j1 + 1)) Or (X(j1) = X(j1 + 1) And Xo = X(j1)) Then ' this is the segment that includes X and Z
                     iNint = j1
                     ' A vertical surface segment at the wall takes the lower of its two elevations
                     ' as the wall-top elevation. Looking right, the walk then starts after that
@@ -216,7 +216,7 @@ Partial Module MOD_PARATIE
                 For j1 = i1 To iNint - 1
                     LR = Mod_Math.LineLength(X1, Z1, X(j1 + 1), Z(j1 + 1))
                     LineLength += LR
-                    Zacc += LR * (Ztop + Z1) / 2
+                    Zacc += LR * (Z1 + Z(j1 + 1)) / 2
                     X1 = X(j1 + 1) : Z1 = Z(j1 + 1)
                 Next j1
             Else
@@ -233,7 +233,7 @@ Partial Module MOD_PARATIE
                     Else
                         LR = Mod_Math.LineLength(X1, Z1, X(j1 + 1), Z(j1 + 1))
                         LineLength += LR
-                        Zacc += LR * (Ztop + Z1) / 2
+                        Zacc += LR * (Z1 + Z(j1 + 1)) / 2
                         X1 = X(j1 + 1) : Z1 = Z(j1 + 1)
 
                     End If
@@ -269,9 +269,9 @@ Partial Module MOD_PARATIE
 
         If UseTempCode0 = False Then
             PARATIE_ReturnClayString += "*Set User Specified Default KaP, KpP for clay type soil" & vbCrLf
-            PARATIE_ReturnClayString += "* Base parameters: FRcv= " & Math.Round(SL.FRcv, 3) & ", KaCV= " & Math.Round(SL.KaCV, 3) & ", KpCV= " & Math.Round(SL.KpCV, 3) & ", FRpeak= " & Math.Round(SL.FRpeak, 3) & ", KaP= " & Math.Round(SL.KaP, 3) & ", KpP= " & Math.Round(SL.KpP, 3) & "Su= " & Math.Round(SL.Su / MyC, 3) & ""
+            PARATIE_ReturnClayString += "* Base parameters: FRcv= " & Math.Round(SL.FRcv, 3) & ", KaCV= " & Math.Round(SL.KaCV, 3) & ", KpCV= " & Math.Round(SL.KpCV, 3) & ", FRpeak= " & Math.Round(SL.FRpeak, 3) & ", KaP= " & Math.Round(SL.KaP, 3) & ", KpP= " & Math.Round(SL.KpP, 3) & "Su= " & Math.Round(SL.Su / MyC, 3) & "" & vbCrLf
 
-            PARATIE_ReturnClayString = "Clay " & UNDR & " " & SL.FRcv & " " & SL.KaCV & " " & SL.KpCV & " " & SL.FR & " " & SL.KaP & " " & SL.KpP & " " & SL.Su / MyC & " " & SL.Eu & " " & SL.Kwu & vbCrLf
+            PARATIE_ReturnClayString += "Clay " & UNDR & " " & SL.FRcv & " " & SL.KaCV & " " & SL.KpCV & " " & SL.FR & " " & SL.KaP & " " & SL.KpP & " " & SL.Su / MyC & " " & SL.Eu & " " & SL.Kwu & vbCrLf
             KaCV = SL.KaCV : KaP = SL.KaP : KpCV = SL.KpCV : KpP = SL.KpP
             MyFRcv = SL.FRcv : MyFRp = SL.FRpeak
             tempSKa = "Clay model: Default Ka (from soil type dialog) used in all stages"
@@ -382,7 +382,7 @@ Partial Module MOD_PARATIE
 
             Else
                 'New approach as of ZalreRel 2021 v1.4d
-                RKpCV = MODsoils.Kp_ButteeTable(RFRcvD, 0, 0, True, True)
+                RKpCV = MODsoils.Kp_ButteeTable(0, 0, RFRcv, True, True)
                 RKpCV *= (1 / ResErth)
                 MySKA += "* KpCVcalc= (1 / Fres) x KpCV Caquot (" & RFRcv & " = " & Math.Round(RKpCV, 3) & vbCrLf
             End If
