@@ -75,10 +75,12 @@ Partial Module MOD_PARATIE
         For i = 0 To ST.Count - 1
             'ignore stage if zero alpha of wall is entered
             If DR_Side(i) <= 0 Then bNeg = SingleStageSurfaceAlpha(tempDown, ST(i), 1) Else bNeg = SingleStageSurfaceAlpha(tempDown, ST(i), 0)
-            If drive <= 0 Then bPos = SingleStageSurfaceAlpha(tempUp, ST(i), 0) Else bPos = SingleStageSurfaceAlpha(tempUp, ST(i), 1)
+            If DR_Side(i) <= 0 Then bPos = SingleStageSurfaceAlpha(tempUp, ST(i), 0) Else bPos = SingleStageSurfaceAlpha(tempUp, ST(i), 1)
             'assign alpha uphill or down hill values
             UseSingleAlphaUphill(i) = bNeg
+            AlphaUphill(i) = tempDown
             UseSingleAlphaDownHill(i) = bPos
+            AlphaDownHill(i) = tempUp
 
         Next i
 
