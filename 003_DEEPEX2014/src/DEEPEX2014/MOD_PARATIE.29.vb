@@ -27,10 +27,10 @@ Partial Module MOD_PARATIE
                 Dim y1 As Double = MyB.MyLayers(iLayer).EL
 
                 ' Stress is taken at the middle of the layer, not at its top. For a layer that is
-                ' not the last one, the midpoint runs to the EL of the last boring layer; for
+                ' not the last one, the midpoint runs to the EL of the next boring layer; for
                 ' example, EL 10 and 2 give y1 = 6.
                 If iLayer < bn Then
-                    y1 = 0.5 * (y1 + MyB.MyLayers(bn).EL)
+                    y1 = 0.5 * (y1 + MyB.MyLayers(iLayer + 1).EL)
                 Else
                     Dim MyELbottom As Double
 
@@ -57,9 +57,9 @@ Partial Module MOD_PARATIE
 
                 ' The difference is clamped at zero, so points on the dry side of the water level
                 ' carry no pressure. With Gw = 10, a difference of 3 and ConvG = 1, this gives 30.
-                WPpltU = Gw * Max(y1 - ELact, 0.0#) * DS.ProjectInfo.ConvG
+                WPpltU = Gw * Max(ELact - y1, 0.0#) * DS.ProjectInfo.ConvG
 
-                WPplt = Gw * Max(y1 - ELexc, 0.0#) * DS.ProjectInfo.ConvG
+                WPplt = Gw * Max(ELexc - y1, 0.0#) * DS.ProjectInfo.ConvG
 
                 Dim DFRupperTEST, DRFlowerTEST As Double
 
