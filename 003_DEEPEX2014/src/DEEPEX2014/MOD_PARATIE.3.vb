@@ -156,6 +156,8 @@ Partial Module MOD_PARATIE
             WallTop0 = Max(WallTop0, WallTop)
             WallBot0 = Min(WallBot0, WallBot)
         End If
+        MyWallTop = WallTop0
+        MyWallBot = WallBot0
 
     End Sub
     Public Function PAR_ADD_SOILgeneral(ByRef ST As List(Of Stage), ByRef MyBottom As Double, ByRef MyTop As Double, Wname As String, ByRef nW As Integer, snL As String, snR As String, ByRef DR_SideParatie As Integer, ByRef DS As DesignSection, ByRef ForceDR_Side As Boolean) As String
