@@ -128,9 +128,13 @@ Namespace DEEPEX2014
         ''' </summary>
         Public Function CalcEquivalentK(ByRef DXF As Double, ByRef DH As Double, ByRef AveSVE1 As Double, ByRef MinVal As Double) As Double
             Try
-                ' Double division by zero does not throw in .NET. It gives Infinity, or NaN for
-                ' 0/0, and Math.Max passes NaN through.
-                CalcEquivalentK = DXF / (DH * AveSVE1)
+                ' Double division by zero does not throw in .NET, so a zero denominator is checked
+                ' here and takes the same fallback of 1.
+                If DH * AveSVE1 = 0 Then
+                    CalcEquivalentK = 1
+                Else
+                    CalcEquivalentK = DXF / (DH * AveSVE1)
+                End If
             Catch ex As Exception
                 CalcEquivalentK = 1
             End Try
