@@ -291,7 +291,7 @@ errx:
                         Calculate_WaterPressures_2WALLS(N, DS.Staging(0).Wres, DS.Staging(0).S(N), DS.Staging(1).S(N), DS.Staging(0).S(N).Water, DS.Staging(1).S(N).Water, MyB, Nw, MyI, MySoils, TempUserCode, DS, UseCustomLineMode, True, MyScratch, P3)
                         DS.Staging(1).S(N).FlowNetIsCalculated = DS.Staging(0).S(N).FlowNetIsCalculated
                     Case Else
-                        Calculate_WaterPressures(N, DS.Staging(Nw).Wres, ST(N), DS.Staging(1).S(N).Water, MyB, MyI, MySoils, TempUserCode, DS, UseCustomLineMode, DS.Staging(0).MyWall, True, MyScratch, P3)
+                        Calculate_WaterPressures(N, DS.Staging(Nw).Wres, ST(N), DS.Staging(0).S(N).Water, MyB, MyI, MySoils, TempUserCode, DS, UseCustomLineMode, DS.Staging(0).MyWall, True, MyScratch, P3)
 
                 End Select
 
@@ -312,7 +312,7 @@ errx:
                     End If
 
                     Calculate_VerticalStresses_Soil(N, DS.Staging(Nw).MyWall, MyB, DS.Staging(Nw).S(N), GWT, MyI.UnitSystem, MySoils, DS.ProjectInfo, DS, Nw, UseCustomLineMode, TempUserCode, True, MyRes, DS.Staging(Nw).Wres, P3)
-                    Activate_Springs(N, DS.Staging(Nw).Wres, ST(N), DS, Nw, DS.Staging(Nw).MyWall)
+                    Activate_Springs(N, DS.Staging(Nw).Wres, DS.Staging(Nw).S(N), DS, Nw, DS.Staging(Nw).MyWall)
                 Next
             Next
         End If
