@@ -194,8 +194,8 @@ JumpOut:
             U_KpED(L) = Return_KpEQ(MyFRU(L, MyN), False, Kxm1, gm, gm_adj, qw, MyST.UseWallFRA, Ax, Az, MyI, False, II, tQuayWall, AlphaUphill, EQflag, UseMOKE, echo, tempSpace, MyWi)
             U_KpEW(L) = Return_KpEQ(MyFRU(L, MyN), False, Kxm1, gm, gm_adj, qw, MyST.UseWallFRA, Ax, Az, MyI, True, II, tQuayWall, AlphaUphill, EQflag, UseMOKE, echo, tempSpace, MyWi)
 
-            D_KaED(L) = Return_KaEQ(MyFRD(L, MyN), False, Kxm1, gm, gm_adj, qw, MyST.UseWallFRA, Ax, Az, MyI, False, II, tQuayWall, AlphaUphill, EQflag, echo, tempSpace, KPEmethod, XmlRes, MyWi)
-            D_KaEW(L) = Return_KaEQ(MyFRD(L, MyN), False, Kxm1, gm, gm_adj, qw, MyST.UseWallFRA, Ax, Az, MyI, True, II, tQuayWall, AlphaUphill, EQflag, echo, tempSpace, KPEmethod, XmlRes, MyWi)
+            D_KaED(L) = Return_KaEQ(MyFRD(L, MyN), False, Kxm1, gm, gm_adj, qw, MyST.UseWallFRA, Ax, Az, MyI, False, II, tQuayWall, AlphaDownhill, EQflag, echo, tempSpace, KPEmethod, XmlRes, MyWi)
+            D_KaEW(L) = Return_KaEQ(MyFRD(L, MyN), False, Kxm1, gm, gm_adj, qw, MyST.UseWallFRA, Ax, Az, MyI, True, II, tQuayWall, AlphaDownhill, EQflag, echo, tempSpace, KPEmethod, XmlRes, MyWi)
 
 
             'generatiing the passive and for Q3D
@@ -328,7 +328,7 @@ JumpOut:
             Next j
         Next i
         'now check supports and wall elements.
-        If DS.Supports.Count - 1 <> 0 Then
+        If DS.Supports.Count <> 0 Then
             For i = 0 To DS.Supports.Count - 1
                 If DS.Supports(i).IsSlave = False Then Continue For
                 ' IsActive holds one flag per stage, so its upper bound sets how many stages are
