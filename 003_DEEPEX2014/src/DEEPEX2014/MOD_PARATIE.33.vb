@@ -32,6 +32,7 @@ Partial Module MOD_PARATIE
         Dim iWallElem As Integer
         Dim NP As Integer
         Dim CalcFileLenght As Long
+        Dim ElChanged As Boolean
 
         ' t keeps the shape type, except that a shape 2 wall that ignores hoop action is treated
         ' as 0. Only t = 2 makes the beam sections read a fourth (hoop) column.
@@ -517,14 +518,15 @@ D4:
             ' having been read earlier in the same pass; otherwise Nel is still 0.
             Nel = xi3.GetUpperBound(0)
 
-            If Nel <> DS.Staging(0).Wres.RES.EL.GetUpperBound(0) Then
+            ElChanged = Nel <> DS.Staging(0).Wres.RES.EL.GetUpperBound(0)
+            If ElChanged Then
                 ReDim DS.Staging(0).Wres.RES.EL(Nel)
             End If
 
             For L = 0 To Nel
                 DS.Staging(0).Wres.RES.EL(L) = xi3(L)
             Next
-            If Nel <> DS.Staging(0).Wres.RES.EL.GetUpperBound(0) Then
+            If ElChanged Then
                 DS.Staging(0).Wres.RedimWallResultsForNLread(DS.GetNumberOfStages, xi3, Explicit_Slaves)
             End If
 
@@ -1143,13 +1145,14 @@ D10:
             ' and right soil sections; the per-step displacement section also sets it when it
             ' reallocates.
             NelR = xi3.GetUpperBound(0)
-            If NelR <> DS.Staging(1).Wres.RES.EL.GetUpperBound(0) Then
+            ElChanged = NelR <> DS.Staging(1).Wres.RES.EL.GetUpperBound(0)
+            If ElChanged Then
                 ReDim DS.Staging(1).Wres.RES.EL(NelR)
             End If
             For L = 0 To NelR
                 DS.Staging(1).Wres.RES.EL(L) = xi3(L)
             Next
-            If NelR <> DS.Staging(1).Wres.RES.EL.GetUpperBound(0) Then
+            If ElChanged Then
 
                 ReDim DS.Staging(1).Wres.RES.MenvN(NelR)
                 ReDim DS.Staging(1).Wres.RES.MenvP(NelR)
