@@ -158,7 +158,7 @@ Partial Module MOD_PARATIE
                 WactualTEMP.BR(iBOT) = Math.Asin(1.0)
             Next
         End If
-        MOD_DeepCalculator.Activate_Springs(MyN, WactualTEMP, DS.Staging(0).S(MyN), DS, iW, DS.Staging(iW).MyWall)
+        MOD_DeepCalculator.Activate_Springs(MyN, WactualTEMP, DS.Staging(iW).S(MyN), DS, iW, DS.Staging(iW).MyWall)
         '   For original Rankine case or Active Box
         MOD_DeepCalculator.SetUp_SoilSpringStrengthsOneStage(MyN, EQboring, WactualTEMP, DS.Staging(iW).S(MyN),
                                             DS.Water(iW, MyN), MySoils, tempUserCode, DS, iW, False, DS.Staging(iW).MyWall, P3.Soils, P3)
@@ -230,7 +230,7 @@ Partial Module MOD_PARATIE
         ' iteration, including skipped ones, so tempI always equals iBOT.
         For iBOT = 1 To Nlayers - 1
             tempI = tempI + 1
-            If ElBox(iBOT) > YwStageBot And ElBox(iBOT + 1) <= YwStageTop Then
+            If ElBox(iBOT) > YwStageBot And Math.Max(YwStageBot, ElBox(iBOT + 1)) < YwStageTop Then
                 Ytop = Math.Min(ElBox(iBOT), YwStageTop)
                 Ybot = Math.Max(ElBox(iBOT + 1), YwStageBot)
                 iBOXtop = MOD_Walls.Find_iAtEL(WactualTEMP, Ytop)
