@@ -131,7 +131,7 @@ Partial Module MOD_PARATIE
 
             ' A zero step comes from a point at ground level, where the depth is 0.
             If nextstep = 0.0 Then
-                nextstep = 0.025 * (ys_grnd - MyZ)
+                nextstep = 0.025 * (MyW.RES.L)
                 If test = ys Then
                     If test = MyX Then
                         test = MyX + 0.01
@@ -188,10 +188,11 @@ Partial Module MOD_PARATIE
             Next
             FactCVmax = tempcritCV
             FactPKmax = tempcritPK
-            ' If no force beat 0, the middle sample index CInt(NF/2) is used. Xcrit is left
-            ' unchanged.
+            ' If no force beat 0, the middle sample index CInt(NF/2) is used for Xcrit and
+            ' Zcrit.
             If tempcrit = 0.0 Then
                 Ddepth = Xwedge(CInt(NF / 2))
+                Xcrit = Xwedge(CInt(NF / 2))
                 Zcrit = Zwedge(CInt(NF / 2))
             End If
             Return tempcrit
@@ -271,6 +272,7 @@ Partial Module MOD_PARATIE
             FactPKmax = tempcritPK
             If tempcrit = 0.0 Then
                 Ddepth = Xwedge(CInt(NF / 2))
+                Xcrit = Xwedge(CInt(NF / 2))
                 Zcrit = Zwedge(CInt(NF / 2))
             End If
             Return tempcrit
