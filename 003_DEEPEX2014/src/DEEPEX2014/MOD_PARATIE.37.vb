@@ -79,8 +79,13 @@ Partial Module MOD_PARATIE
             c_Clay(Count) = 0
         End If
         FR(Count) = SoilC.FR * Math.PI / 180
-        FRcv(Count) = SoilC.FRcv * Math.PI / 180
-        FRpeak(Count) = SoilC.FRpeak * Math.PI / 180
+        If SoilC.SoilType = 1 Then
+            FRcv(Count) = SoilC.FRcv * Math.PI / 180
+            FRpeak(Count) = SoilC.FRpeak * Math.PI / 180
+        Else
+            FRcv(Count) = FR(Count)
+            FRpeak(Count) = FR(Count)
+        End If
         AreSlab(Count) = 0
         If SoilC.SoilType = 1 Then
             AreSlab(Count) = -1
