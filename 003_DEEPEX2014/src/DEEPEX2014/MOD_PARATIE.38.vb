@@ -179,7 +179,7 @@ Partial Module MOD_PARATIE
                     End If
 
                     'this is the check for steep geometry
-                    If ZZ1 < 0.25 Then Exit For
+                    If ZZ1 < 0.2 Then Exit For
                     If Double.IsInfinity(ZZ1) = True Then Exit For
 
                 Next xx
