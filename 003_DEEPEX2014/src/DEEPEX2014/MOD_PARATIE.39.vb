@@ -176,6 +176,13 @@ Partial Module MOD_PARATIE
 
             LL_C2(NUMdzv) = tmpI.c / SloDLY
             LL_PHI(NUMdzv) = tmpI.FR * PI / 180
+            If tmpI.SoilType = 1 Then
+                LL_C2k(NUMdzv) = tmpI.FRcv * PI / 180
+                LL_AWWPk(NUMdzv) = tmpI.FRpeak * PI / 180
+            Else
+                LL_C2k(NUMdzv) = LL_PHI(NUMdzv)
+                LL_AWWPk(NUMdzv) = LL_PHI(NUMdzv)
+            End If
 
             LL_EL(NUMdzv) = MODwater.Water_EL(MyN, GWT, LL_X(NUMdzv), MyW.RES.X, DS.Staging(0).S(MyN))
             LL_SU(NUMdzv) = MOD_DeepCalculator.SVE(P3.Slabs, MyN, LL_X(NUMdzv), LL_Y(NUMdzv), LL_Y(NUMdzv), 0.0 _
@@ -271,7 +278,7 @@ Partial Module MOD_PARATIE
 
                 LL_SU(i) = MOD_DeepCalculator.SVE(P3.Slabs, MyN, LL_X(i), LL_Y(i), LL_EL(i), 0.0, MyST, MyB, MyWi, False, MyU, MySoils, DS, False, UseCustomLineMode, tempUserCode, True, P3)
 
-                If (X1 >= 0) Then
+                If (X1 >= X0) Then
                     LL_YW(i) = MODwater.Water_UatXYZ(MyN, GWT, MyWi, MyST, MySTF, Min(LL_X(i), X_Lim), LL_Y(i), 0.0, MyU, DS.ProjectInfo, DS, MyW, P3)
                 Else
                     LL_YW(i) = MODwater.Water_UatXYZ(MyN, GWT, MyWi, MyST, MySTF, Max(LL_X(i), X_Lim), LL_Y(i), 0.0, MyU, DS.ProjectInfo, DS, MyW, P3)
@@ -279,7 +286,7 @@ Partial Module MOD_PARATIE
 
                 LL_Y1(i) = MOD_DeepCalculator.Y_Surface(MyN, LL_X(i), MyST, MyWi, P3, False)
 
-                If (X1 >= 0) Then
+                If (X1 >= X0) Then
                     LL_YWS(i) = Max(0, MODwater.Water_U(MyN, GWT, Min(LL_X(i), X_Lim), LL_Y1(i), MyW.RES.X, MyU, DS.ProjectInfo, DS))
                 Else
                     LL_YWS(i) = Max(0, MODwater.Water_U(MyN, GWT, Max(LL_X(i), X_Lim), LL_Y1(i), MyW.RES.X, MyU, DS.ProjectInfo, DS))
@@ -293,7 +300,7 @@ Partial Module MOD_PARATIE
                 LL_WallSlope(KTA) = Math.Atan((LL_Y(i) - LL_Y(i - 1)) / (A1))
                 LL_Alpha2(KTA) = Math.Atan((LL_Y1(i) - LL_Y1(i - 1)) / (A1))
 
-                If (X1 >= 0) Then
+                If (X1 >= X0) Then
                     LL_WayLen(i) = MODwater.Water_LineF(MyN, GWT, MyWi, MyST, Min(LL_X(i), X_Lim), LL_Y(i), Min(LL_X(i), X_Lim), LL_Y1(i), 1.0, MyU, DS.ProjectInfo, DS, MyW, P3, MySTF)
                 Else
                     LL_WayLen(i) = MODwater.Water_LineF(MyN, GWT, MyWi, MyST, Max(LL_X(i), X_Lim), LL_Y(i), Max(LL_X(i), X_Lim), LL_Y1(i), 1.0, MyU, DS.ProjectInfo, DS, MyW, P3, MySTF)
