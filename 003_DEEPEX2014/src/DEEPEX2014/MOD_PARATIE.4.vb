@@ -33,12 +33,12 @@ Partial Module MOD_PARATIE
                 'Scaling for Paratie here is from the base parameters for non-clays
                 OUT &= "*Set User Specified Default KaP, KpP for non-clay layers" & vbCrLf
 
-                OUT = "Resistance " & SL.c / UC & " " & SL.FR & " " & Math.Round(SL.KaP, 3) & " " & Math.Round(SL.KpP, 3) & vbCrLf
+                OUT &= "Resistance " & SL.c / UC & " " & SL.FR & " " & Math.Round(SL.KaP, 3) & " " & Math.Round(SL.KpP, 3) & vbCrLf
             Else
                 OUT &= "*Non-clay KaP & KpP set to zero designates that both Ka & Kp are calculated within Paratie" & vbCrLf
 
                 ' Writing KaP and KpP as 0 tells the engine to compute Ka and Kp itself.
-                OUT = "Resistance " & SL.c / UC & " " & SL.FR & " " & 0 & " " & 0 & vbCrLf
+                OUT &= "Resistance " & SL.c / UC & " " & SL.FR & " " & 0 & " " & 0 & vbCrLf
             End If
 
         Else
@@ -80,7 +80,7 @@ Partial Module MOD_PARATIE
                 End If
 
                 OUT &= "*Set User Specified Default KaP, KpP for clay type soil" & vbCrLf
-                OUT &= "* Base parameters: UND=1 FRcv= " & Math.Round(SL.FRcv, 3) & ", KaCV= " & Math.Round(SL.KaCV, 3) & ", KpCV= " & Math.Round(SL.KpCV, 3) & ", FRpeak= " & Math.Round(SL.FRpeak, 3) & ", KaP= " & Math.Round(SL.KaP, 3) & ", KpP= " & Math.Round(SL.KpP, 3) & "Su= " & Math.Round(SL.Su / UC, 3) & ""
+                OUT &= "* Base parameters: UND=1 FRcv= " & Math.Round(SL.FRcv, 3) & ", KaCV= " & Math.Round(SL.KaCV, 3) & ", KpCV= " & Math.Round(SL.KpCV, 3) & ", FRpeak= " & Math.Round(SL.FRpeak, 3) & ", KaP= " & Math.Round(SL.KaP, 3) & ", KpP= " & Math.Round(SL.KpP, 3) & "Su= " & Math.Round(SL.Su / UC, 3) & vbCrLf
 
                 'Base parameters single value  Su
                 Dim Sulocal As Double = SL.Su
@@ -142,7 +142,7 @@ Partial Module MOD_PARATIE
                     OUT &= "* Su adjusted for vertical adhesion by f= SQRT(1+ adhesion percent/100)= " & Math.Round(fAdhesionSu, 3) & vbCrLf
                 End If
 
-                OUT = "Clay " & iUnDrained & " " & SL.FRcv & " " & Math.Round(SL.KaCV, 3) & " " & Math.Round(SL.KpCV, 3) & " " & SL.FRpeak & " " & Math.Round(SL.KaP, 3) & " " & Math.Round(SL.KpP, 3) & " " & Math.Round(Sulocal / UC, 3) & " " & Eu & " " & Math.Round(Kwu, 3) & vbCrLf
+                OUT &= "Clay " & iUnDrained & " " & SL.FRcv & " " & Math.Round(SL.KaCV, 3) & " " & Math.Round(SL.KpCV, 3) & " " & SL.FRpeak & " " & Math.Round(SL.KaP, 3) & " " & Math.Round(SL.KpP, 3) & " " & Math.Round(Sulocal / UC, 3) & " " & Eu & " " & Math.Round(Kwu, 3) & vbCrLf
 
             Else
                 'it's clay and we are comparing to reference stage 1 code input that is numeric
@@ -557,7 +557,7 @@ Partial Module MOD_PARATIE
                 ' This happens only when MomentEffective is above 0.
                 If SP.TreatSlabAsPlug(iSP) = True Then
                     ws = 0
-                    CalcString1 &= tempSpace1 & "*Deadload for slab set to zero because slab is treated as baseslab, load goes to ground at activation." & vbCrLf
+                    If OptionIgnoreParatieCommentsB = False Then CalcString1 &= tempSpace1 & "*Deadload for slab set to zero because slab is treated as baseslab, load goes to ground at activation." & vbCrLf
                     Exit For
                 End If
             Next
