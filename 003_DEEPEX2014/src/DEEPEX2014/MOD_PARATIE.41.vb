@@ -878,7 +878,7 @@ Setup_DS:
         End If
         If DS.UseRightWall Then
             If DS.Staging(1).MyWall.UseRT_Wall Then
-                SP_Command = PAR_GEN_CELA_RTbaseROT("RTR_Base", WallNames(1), MyI, DS.Staging(1).RT_Wal.y(1))
+                SP_Command = PAR_GEN_CELA_RTbaseROT("RTR_Base", WallNames(1), MyI, DS.Staging(1).RT_Wal.y(0))
                 SP_Commands = SP_Commands & SP_Command
                 SP_Commands = SP_Commands & vbCrLf
             End If
@@ -1660,6 +1660,7 @@ JustRightWall:
                     End If
 
                     'before we activate advanced strip, we should correct the faulty stresses from before
+                    sp2 = ""
                     If i >= 1 Then sp2 = PAR_SURCHARGES_TO_FieldSurcharge(DS.Surcharges, DS.Staging(0).S(i - 1), i - 1, DS.Staging(0).Wres, DepthFactorL, SpreadFactorL, 0, SailHighPL, DS, SoilCodeIndex1, True, DrivingSideSoilL(i - 1), Stars, False, MyXML(0), P3)
 
                     SP_Command = PAR_SURCHARGES_TO_FieldSurcharge(DS.Surcharges, DS.Staging(0).S(i), i, DS.Staging(0).Wres, DepthFactorL, SpreadFactorL, 0, SailHighPL, DS, SoilCodeIndex1, True, DrivingSideSoilL(i), Stars, False, MyXML(0), P3)
@@ -1698,6 +1699,7 @@ JustRightWall:
                         SP_Command = PARATIE_ADD_Surcharge(0, DS.Staging(0).S(i).SurfaceL(DS.Staging(0).S(i).SurfaceL.GetUpperBound(0)).Y, 0, DS.Staging(0).S(i).SurfaceR(0).Y)
                     End If
 
+                    sp2 = ""
                     If i >= 1 Then sp2 = PAR_SURCHARGES_TO_FieldSurcharge(DS.Surcharges, DS.Staging(0).S(i - 1), i - 1, DS.Staging(0).Wres, DepthFactorL, SpreadFactorL, 0, SailHighPL, DS, SoilCodeIndex1, False, DrivingSideSoilL(i - 1), Stars, False, MyXML(0), P3)
 
                     SP_Command = PAR_SURCHARGES_TO_FieldSurcharge(DS.Surcharges, DS.Staging(0).S(i), i, DS.Staging(0).Wres, DepthFactorL, SpreadFactorL, 0, SailHighPL, DS, SoilCodeIndex1, False, DrivingSideSoilL(i), Stars, False, MyXML(0), P3)
@@ -2084,7 +2086,7 @@ DONE_RIGHT_DATA:
                             If Not OptionIgnoreParatieCommentsB Then SP_Commands = SP_Commands & Stars & "*17.2.1: ADD RIGHT WALL SURCHARGES CALCULATED OUTSIDE FROM PARATIE ENGINE" & vbCrLf
 
                             For iC = 0 To DS.Staging(1).Wres.Nd() - 1
-                                If DS.Staging(1).Wres.QpresJ(iC + 1, i) <> 0 Or DS.Staging(1).Wres.QpresI(iC, i) <> 0 Then
+                                If DS.Staging(1).Wres.QpresI(iC + 1, i) <> 0 Or DS.Staging(1).Wres.QpresJ(iC, i) <> 0 Then
                                     SP_Commands = SP_Commands & Stars & Stars & "dload step " & WallNames(1) & " " & Math.Round(DS.Staging(1).Wres.RES.EL(iC + 1), 3) & " " & Math.Round(DS.Staging(1).Wres.QpresI(iC + 1, i), 4) & " " & Math.Round(DS.Staging(1).Wres.RES.EL(iC), 3) & " " & Math.Round(DS.Staging(1).Wres.QpresJ(iC, i), 4) & vbCrLf
                                 End If
                             Next
@@ -2150,7 +2152,7 @@ DONE_RIGHT_DATA:
                             If Not OptionIgnoreParatieCommentsB Then SP_Commands = SP_Commands & Stars & "*17.2.1B: ADD RIGHT WALL SURCHARGES CALCULATED OUTSIDE FROM PARATIE ENGINE, FOR LOADS NOT CONFORMING TO PARATIE APPROACH" & vbCrLf
 
                             For iC = 0 To DS.Staging(1).Wres.Nd() - 1
-                                If DS.Staging(1).Wres.QpresJ(iC + 1, i) <> 0 Or DS.Staging(1).Wres.QpresI(iC, i) <> 0 Then
+                                If DS.Staging(1).Wres.QpresI(iC + 1, i) <> 0 Or DS.Staging(1).Wres.QpresJ(iC, i) <> 0 Then
                                     SP_Commands = SP_Commands & Stars & Stars & "dload step " & WallNames(1) & " " & Math.Round(DS.Staging(1).Wres.RES.EL(iC + 1), 3) & " " & Math.Round(DS.Staging(1).Wres.QpresI(iC + 1, i), 4) & " " & Math.Round(DS.Staging(1).Wres.RES.EL(iC), 3) & " " & Math.Round(DS.Staging(1).Wres.QpresJ(iC, i), 4) & vbCrLf
                                 End If
                             Next
