@@ -288,7 +288,7 @@ Has_DONE:
 
             End If
 
-            If s.IsIntersected(x) Then
+            If s.PointIsWithin(x, MyY) Then
                 Dim LastSoil As Integer = MyB.MyLayers(j).LayerIndx
                 Dim BaseSoil As Integer = LastSoil
                 ' The upper bound nST is inclusive.
