@@ -545,7 +545,7 @@ GoRight2:
                         QtotRIGHT += S(ii).Qz(0, i) * FSmultiplier
                         FoundFieldSurcharge = True
 
-                        counterLEFT += 1
+                        counterRIGHT += 1
                         YfsRIGHT = ST.SurfaceR(0).Y
                     End If
                 End If
@@ -630,7 +630,7 @@ GoRight2:
                     End If
 
                     If OptionIgnoreParatieCommentsB = False Then
-                        CC = "* Field surcharge applied " + vbCrLf + CCC + vbCrLf + CCC + CC + vbCrLf
+                        CC = "* Field surcharge applied " + vbCrLf + CCC + vbCrLf + CC + vbCrLf
                     End If
 
 
