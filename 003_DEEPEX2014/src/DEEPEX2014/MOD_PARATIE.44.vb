@@ -272,6 +272,9 @@ Partial Module MOD_PARATIE
             Else
                 DrawLeaderAngle(g, CX1, CY1, 0, Math.PI / 4, LABLOC.BOTRIGHT, 10, 20, Stemp, ArColor, MyF)
             End If
+            myP.Dispose()
+            myB.Dispose()
+            myDs.MyPen.Dispose()
 
         End Sub
 
@@ -293,6 +296,7 @@ Partial Module MOD_PARATIE
             M2.WallIndex = WallIndex
             M2.IsPerm = IsPerm
             M2.Z = Z
+            M2.X = X
             M2.Type = Type
         End Sub
 
@@ -482,7 +486,7 @@ Partial Module MOD_PARATIE
                 If IsFavorable(MyN) = True Then
                     F_val = tempCase.F_LPfavor
                 Else
-                    Return tempCase.F_LP
+                    F_val = tempCase.F_LP
                 End If
 
             End If
