@@ -119,11 +119,11 @@ Partial Module MOD_PARATIE
             DS.IsCalculated = True
         End Function
         Public Shared Function ReadXMLengineResultSet(ByRef wl As XmlNodeList, ByRef DS As DesignSection, ByRef content As String, ByRef keywordSTR As String, ByRef wallSTR As String, ByRef stageSTR As String) As Boolean
-            ' Only the exact string "Rightwall" selects wall 1 here, and everything else uses wall
-            ' 0. The cases below compare in lowercase with spaces removed.
+            ' Only "rightwall", compared in lowercase with spaces removed, selects wall 1 here, and
+            ' everything else uses wall 0. The cases below compare the same way.
             Dim WallIndex As Integer = 0
             If wallSTR IsNot Nothing Then
-                If wallSTR = "Rightwall" Then
+                If wallSTR.ToLower.Replace(" ", "") = "rightwall" Then
                     WallIndex = 1
                 End If
             End If
