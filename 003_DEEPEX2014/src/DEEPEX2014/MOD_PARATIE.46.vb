@@ -141,6 +141,7 @@ Partial Module MOD_PARATIE
                         ReadWireSupportResult(rn.ChildNodes, DS.Supports(spIndex))
                 End Select
             Next
+            Return True
         End Function
         ''' <summary>
         ''' Reads one wire support's forces, one per "step". n starts at -1, so the first step
@@ -238,6 +239,7 @@ Partial Module MOD_PARATIE
                         ReadTrusSupportResult(rn.ChildNodes, DS.Supports(spIndex))
                 End Select
             Next
+            Return True
         End Function
         ''' <summary>
         ''' Uses the same stage counting as ReadWireSupportResult: "step" must come before "force"
@@ -435,6 +437,7 @@ Partial Module MOD_PARATIE
                         ReadSlabSupportResult(rn.ChildNodes, DS.Supports(spIndex))
                 End Select
             Next
+            Return True
         End Function
         ''' <summary>
         ''' Reads like ReadTrusSupportResult, plus the shears at both ends and the moment at the
