@@ -220,6 +220,9 @@ Public Module MOD_PrescribedConditions
                 MODgraphs.DrawLeaderAngle(g, X, Y, 0, -VAL * Math.PI / 180, 2, 10, 20, testo, AscR)
 
             End If
+            PEN.Dispose()
+            B1.Dispose()
+            DataSerieStyle.MyPen.Dispose()
         End Sub
         Public Shared Sub Delete_PrescribedLoad(ByRef P As List(Of PrescribedLoad), ByRef nDEL As Integer)
             Try
@@ -283,7 +286,7 @@ Public Module MOD_PrescribedConditions
 
         End Sub
         Public Shared Sub AddStage_PrescribedLoads(ByRef P As List(Of PrescribedLoad))
-            If P.Count - 1 <> 0 Then
+            If P.Count = 0 Then
                 Exit Sub
             End If
             Try
