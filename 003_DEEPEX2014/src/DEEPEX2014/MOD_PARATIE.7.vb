@@ -120,7 +120,9 @@ Partial Module MOD_PARATIE
 
         If OptGenWire Then
             If SP.IsConnectedToHeelBlock Then
-                ' This line writes AdjustedAforHeelblocks, which is still 0.0 at this point.
+                ' The index must point into DS.HeelBlocks. The value passed is the stiffness after
+                ' the cos and k factors.
+                AdjustedAforHeelblocks = RakersAdjustAbyL_ForHeelblocks(SP, DS.HeelBlocks.Item(SP.HeelBlockConnectionIndex), AxialStiffness, DS, CalcString1, tempSpace1, P3)
                 ReturnString = tempSpace1 & "WIRE " & ename & " " & wname & " " & SP.Z & " " & mat & " " & AdjustedAforHeelblocks & " " & ss & " " & SP.Angle & " " & spacing & " " & PH & strSlave & vbNewLine & vbNewLine
             Else
                 'Define the Raker Supports and Forces at Supports
@@ -237,7 +239,7 @@ Partial Module MOD_PARATIE
         Dim AdjustedAforHeelblocks As Double = 0.0
         If OptGenWire Then
             If SP.IsConnectedToHeelBlock Then
-                ' In the WIRE branch the heel block value is computed, unlike the hydraulic
+                ' In the WIRE branch the heel block value is computed, as in the hydraulic
                 ' version.
                 AdjustedAforHeelblocks = RakersAdjustAbyL_ForHeelblocks(SP, DS.HeelBlocks.Item(SP.HeelBlockConnectionIndex), AxialStiffness, DS, CalcString1, tempSpace1, P3)
                 ReturnString = tempSpace1 & "WIRE " & ename & " " & wname & " " & SP.Z & " " & mat & " " & AdjustedAforHeelblocks & " " & ss & " " & SP.Angle & " " & spacing & " " & PH & strSlave & vbNewLine & vbNewLine
