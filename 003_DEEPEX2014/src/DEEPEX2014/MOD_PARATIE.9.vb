@@ -231,8 +231,8 @@ Partial Module MOD_PARATIE
         Dim th As Double
         Select Case ShapeType
             Case 2
-                If IgnoreHoopAct = True Then
-                    isokAct = True
+                If IgnoreHoopAct = False Then
+                    isokAct = False
                 End If
         End Select
         Dim MyStr2 As String
