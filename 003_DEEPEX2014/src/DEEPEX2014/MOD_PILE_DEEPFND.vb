@@ -427,6 +427,7 @@ Public Module MOD_PILE_DEEPFND
             Dim I As Integer
             Z *= U.L
             X *= U.L
+            Y *= U.L
             Lfix *= U.L
             Lfree *= U.L
             Lexternal *= U.L
@@ -443,9 +444,11 @@ Public Module MOD_PILE_DEEPFND
                 Next
             Else
                 If Li.Count > 1 Then
-                    Li(I - 1).Li *= U.L
-                    Li(I - 1).Lf *= U.L
-                    Li(I - 1).dL *= U.L
+                    For I = 1 To Li.Count
+                        Li(I - 1).Li *= U.L
+                        Li(I - 1).Lf *= U.L
+                        Li(I - 1).dL *= U.L
+                    Next
                 End If
             End If
 
@@ -461,6 +464,7 @@ Public Module MOD_PILE_DEEPFND
             If DoRound Then
                 Z = Math.Round(Z, U.rL)
                 X = Math.Round(X, U.rL)
+                Y = Math.Round(Y, U.rL)
                 Lfix = Math.Round(Lfix, U.rL)
                 Lfree = Math.Round(Lfree, U.rL)
                 Lexternal = Math.Round(Lexternal, U.rL)
@@ -514,7 +518,7 @@ Public Module MOD_PILE_DEEPFND
             g.DrawPath(Pens.Black, MyPath)
             ' Shaft grout
             If ShaftIsGrouted Then
-                DRAW_R = ShaftGroutDiameter * MyG.ScaleX
+                DRAW_R = ShaftGroutDiameter * MyI.ConvDX * MyG.ScaleX
                 X = CInt(Xcenter - DRAW_R / 2)
                 Yd = CInt(Ycenter - DRAW_R / 2)
                 MyPath.Reset()
@@ -703,6 +707,7 @@ Public Module MOD_PILE_DEEPFND
                 g.DrawPath(MyPen, MyPath)
 
                 DetectPath.GRP.AddPath(MyPath, True)
+                If LGB IsNot Nothing Then LGB.Dispose()
 
             Next
 
@@ -752,9 +757,12 @@ Public Module MOD_PILE_DEEPFND
                 If IsActiveB Then g.FillPath(LGB, MyPath)
                 g.DrawPath(MyPen, MyPath)
                 DetectPath.GRP.AddPath(MyPath, True)
+                LGB.Dispose()
 
 
             End If
+            MyPath.Dispose()
+            MyPen.Dispose()
 
         End Sub
 
@@ -897,7 +905,7 @@ Public Module MOD_PILE_DEEPFND
                     pE2.X = x1p + dk * Math.Sin(Angle * Math.PI / 180) / 2
                     pE2.Y = y1p + dk * Math.Cos(Angle * Math.PI / 180) / 2
 
-                    MyPath.ClearMarkers()
+                    MyPath.Reset()
 
                     MyPath.AddLine(pE3, pE1)
                     MyPath.AddLine(pE1, pE2)
@@ -1273,12 +1281,12 @@ Public Module MOD_PILE_DEEPFND
 
             If ShaftIsGrouted Then
                 WArrowPiles = Math.Max(MyTB.Dp, ShaftGroutDiameter)
-                WArrowPiles *= MyI.ConvDX
-                WArrowPiles *= MyG.ScaleX
-                WArrowPiles += 3 * 2 ' end is 5 IF NOT SHAFT GROUT, ADD 5 MORE ON EACH SIDE
-                WArrowPiles = Math.Max(WArrowPiles, 4)
-                WArrowPiles /= 2
             End If
+            WArrowPiles *= MyI.ConvDX
+            WArrowPiles *= MyG.ScaleX
+            WArrowPiles += 3 * 2 ' end is 5 IF NOT SHAFT GROUT, ADD 5 MORE ON EACH SIDE
+            WArrowPiles = Math.Max(WArrowPiles, 4)
+            WArrowPiles /= 2
 
             Dim myarrowPen = New Pen(Color.Violet, 2)
             Dim xTOPLEADER, yTOPLEADER As Double
@@ -1585,7 +1593,7 @@ Public Module MOD_PILE_DEEPFND
 
                 Next
             Next
-            MyFont = New Font(MyFont.Name, 15 / 20 * MyFont.SizeInPoints)
+            Dim LabelFont As New Font(MyFont.Name, 15 / 20 * MyFont.SizeInPoints)
             ' Shows the compression cylinder capacity, or the tension one when tension is shown,
             ' rounded to 2 decimals.
             Dim CMB As String = "Fcylinder = " & CStr(Math.Round(Hres.FXcylinderGEO(MyStage), 2)) & " " & MyI.UnitF
@@ -1597,7 +1605,8 @@ Public Module MOD_PILE_DEEPFND
             ' set.
             x1 = ((PtsBelowtip(J).X + PtsBelowtip(0).X) / 2) + 10
             y1 = ((PtsBelowtip(J).Y + PtsBelowtip(0).Y) / 2) - 5
-            g.DrawString(CMB, MyFont, Brushes.Black, CInt(x1), CInt(y1))
+            g.DrawString(CMB, LabelFont, Brushes.Black, CInt(x1), CInt(y1))
+            LabelFont.Dispose()
 
         End Sub
         Public Sub DrawShaftCapNoteGEOnh(ByRef g As Graphics, MyN As Integer, Xo As Integer, Yo As Integer,

@@ -234,7 +234,7 @@ Partial Module MOD_PileClass
                     txExtP1.Y = Yext + tempDimTW0 * Math.Cos(MyPile.Angle * Math.PI / 180) * 0.5 * cos_aplan
 
 
-                    MyGRP.ClearMarkers()
+                    MyGRP.Reset()
                     MyGRP.AddLine(txExt0, txExtP0)
                     MyGRP.AddLine(txExtP0, txExtP1)
                     MyGRP.AddLine(txExtP1, txExt1)
