@@ -195,8 +195,6 @@ Partial Module MOD_PARATIE
                         tempCodeString = "*User Soil Code Used: " & UserSoilCodes(SoilCodeIndex1).Name & ", Case:" & UserSoilCodes(SoilCodeIndex1).S(0).Name & vbCrLf
                         tempCodeString = tempCodeString & "*FS_Su = " & faSU & ", FS_DriveEarth= " & F_DriveEarth & ", FS_gStab= " & F_gSTAB & ", FS_RES= " & F_RES1 & vbCrLf
 
-                        tempCodeString = tempCodeString & "*FS_Su = " & faSU & ", FS_DriveEarth= " & F_DriveEarth & ", FS_gStab= " & F_gSTAB & ", FS_RES= " & F_RES1 & vbCrLf
-
                         tempCodeString = tempCodeString & "*FS_LoadVar = " & F_LV & ", FS_LoadPerm= " & F_LP & ", FS Seismic= " & F_EQ & ", FS_AnchPerm= " & F_ANCH_P & ", FS_AnchTemp= " & F_ANCH_T & vbCrLf
                         If UseStandardizedMethod = True Then
                             tempCodeString = tempCodeString & "*Final wall & support results to be multiplied by FS_DriveEarth Code= " & Math.Round(UserSoilCodes(SoilCodeIndex1).S(0).F_DriveEarth, 3) & vbCrLf
