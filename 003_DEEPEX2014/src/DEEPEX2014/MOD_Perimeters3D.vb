@@ -450,7 +450,7 @@ Public Module MOD_Perimeters3D
                 x1 = NN(N1(0)).X
                 y1 = NN(N1(0)).Y
             End If
-            For i = 1 To n - 1
+            For i = 1 To n
                 If IsVAR(i) Then
                     x2 = NV(N1(i)).X
                     y2 = NV(N1(i)).Y
@@ -462,7 +462,7 @@ Public Module MOD_Perimeters3D
                 x1 = x2
                 y1 = y2
             Next
-            If n > 1 Then
+            If n >= 1 Then
                 i = 0
                 If IsVAR(i) Then
                     x2 = NV(N1(i)).X
@@ -538,10 +538,14 @@ Public Module MOD_Perimeters3D
             Dim SolidBrush As New SolidBrush(MyColor)
             Dim myerr As Exception
             Try
+                GRP.Dispose()
                 GenerateGraphicsPath(NN, NV, MyG, MyI, Xo, Yo, SCLP, GRP, MyOffset)
                 g.DrawPath(Pens.Black, GRP)
                 g.FillPath(SolidBrush, GRP)
             Catch myerr
+            Finally
+                If Not GRP Is Nothing Then GRP.Dispose()
+                SolidBrush.Dispose()
             End Try
         End Sub
         ''' <summary>
@@ -670,8 +674,8 @@ Public Module MOD_Perimeters3D
             Return L
         End Function
         Public Function ReturnElevationAtNode(ByRef i As Integer, ByRef P3 As Project3D_Deep) As Double
-            If IsVAR(i) = False Then Return P3.NODES(i).Z
-            Return P3.NODES_VAR(i).Z(0)
+            If IsVAR(i) = False Then Return P3.NODES(N1(i)).Z
+            Return P3.NODES_VAR(N1(i)).Z(0)
         End Function
         ''' <summary>
         ''' Rebuilds every N1 from its NodeTAG, so indexes follow the node lists as they are now.
@@ -933,7 +937,7 @@ Public Module MOD_Perimeters3D
                 End If
 
             End If
-
+            rematchNodes = found
         End Function
         Public Shared Function ReturnFromTag(ByRef ST3 As List(Of Perimeter3D), ByRef ValTag As String) As Perimeter3D
             For Each t As Perimeter3D In ST3
