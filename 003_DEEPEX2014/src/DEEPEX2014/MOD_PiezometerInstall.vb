@@ -156,9 +156,9 @@ Module MOD_PiezometerInstall
                     Case "Type"
                         TYPE = xRead.InnerText
                     Case "Offset"
-                        ' Offset is read back as an Integer, so a fractional value in the file is
-                        ' rounded.
-                        Dim off As Integer = xRead.InnerText
+                        ' Offset is read back as a Double, so a fractional value in the file is
+                        ' kept.
+                        Dim off As Double = xRead.InnerText
                         Offset = off
                     Case "Note"
                         Note = xRead.InnerText
