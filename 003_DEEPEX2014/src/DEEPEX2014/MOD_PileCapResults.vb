@@ -368,7 +368,7 @@ Partial Public Module MOD_PileCapResults
                 M(8, Rx) = Math.Round(StageCapSummary(i).Dxmax, MyI.RoundDX)
                 M(9, Rx) = Math.Round(StageCapSummary(i).Dymax, MyI.RoundDX)
                 M(10, Rx) = Math.Round(StageCapSummary(i).Dzmax, MyI.RoundDX)
-                M(11, Rx) = Math.Round(StageCapSummary(i).Dzmin, MyI.RoundF)
+                M(11, Rx) = Math.Round(StageCapSummary(i).Dzmin, MyI.RoundDX)
 
 
                 M(12, Rx) = Math.Round(StageCapSummary(i).Cap_MmaxXX, MyI.RoundF)
