@@ -376,9 +376,9 @@ Partial Module MOD_DrawHelicalPileResults
                     End If
                 Loop
             End If
-            ' Adds the fractional part of range/major, times major, to Xmax. Example: Xmax 130,
-            ' major 40 gives 3.25 and so 140.
-            GSD.Xmax = (Math.Abs((GSD.Xmax - GSD.Xmin) / GSD.MajorGridX) - Int((GSD.Xmax - GSD.Xmin) / GSD.MajorGridX)) * GSD.MajorGridX + GSD.Xmax
+            ' Rounds Xmax up to a whole number of major steps above Xmin. Example: Xmax 130,
+            ' major 40 gives 3.25 and so 160.
+            GSD.Xmax = Math.Ceiling((GSD.Xmax - GSD.Xmin) / GSD.MajorGridX) * GSD.MajorGridX + GSD.Xmin
             GSD.XaxisPen = New Pen(Color.Black)
             GSD.XaxisPen.Width = 1
             GSD.UseAutoScale = False

@@ -76,8 +76,8 @@ Partial Module MOD_PileClass
 
             ' A negative LoadTestIndex means no load test is linked, and then the test curve does
             ' not widen the axis.
-            If DS.Staging(MyN).LoadTestIndex >= 0 Then
-                If Project3D.LoadTestRecords.Count > 0 Then
+            If DS.Staging(0).LoadTestIndex >= 0 Then
+                If DS.Staging(0).LoadTestIndex < Project3D.LoadTestRecords.Count Then
                     Dim Pmax = Array_FindMax(Project3D.LoadTestRecords(DS.Staging(0).LoadTestIndex).PY.P)
                     SU = Math.Max(SU, Pmax)
                 End If
@@ -87,8 +87,8 @@ Partial Module MOD_PileClass
 
             ' The structural limits only widen the axis when their vertical lines are drawn
             ' further down, under the same flags 37 and 38.
-            If DrawMyResults(37) Then SU = Math.Max(SU, MyRes.PallSTR(MyN))
-            If DrawMyResults(38) Then SU = Math.Max(SU, MyRes.PultSTR(MyN))
+            If DrawMyResults(37) Then SU = Math.Max(SU, Math.Abs(MyRes.PallSTR(MyN)))
+            If DrawMyResults(38) Then SU = Math.Max(SU, Math.Abs(MyRes.PultSTR(MyN)))
 
             Xmax = SU
             Xmin = 0
@@ -155,7 +155,7 @@ Partial Module MOD_PileClass
             End If
 
             'Adjust the grid
-            MyB.Xmax = (Math.Abs(((MyB.Xmax) - MyB.Xmin) / MyB.MajorGridX) - Int((MyB.Xmax - MyB.Xmin) / MyB.MajorGridX)) * MyB.MajorGridX + MyB.Xmax
+            MyB.Xmax = Math.Ceiling((MyB.Xmax - MyB.Xmin) / MyB.MajorGridX) * MyB.MajorGridX + MyB.Xmin
 
             MyB.XaxisPen = New Drawing.Pen(Drawing.Color.Black)
             MyB.XaxisPen.Width = 1
@@ -225,7 +225,7 @@ Partial Module MOD_PileClass
 
                 If Project3D.LoadTestRecords IsNot Nothing Then
 
-                    X3 = DS.Staging(MyN).LoadTestIndex
+                    X3 = DS.Staging(0).LoadTestIndex
                     ' The index is checked against the record count before the test curve is read.
                     If X3 >= 0 And X3 <= Project3D.LoadTestRecords.Count - 1 Then
                         Draw_NewSingleArrayGraph(g, Project3D.LoadTestRecords.Item(X3).PY.P, Project3D.LoadTestRecords.Item(X3).PY.y, 1, MyB,
@@ -409,7 +409,7 @@ L0:
                 SU = Math.Max(SU, Math.Abs(MyRes.Fx(MyN)))
             End If
 
-            If DS.Staging(0).LoadTestIndex >= 0 Then
+            If DS.Staging(0).LoadTestIndex >= 0 AndAlso DS.Staging(0).LoadTestIndex < Project3D.LoadTestRecords.Count Then
                 Dim Pmax = Array_FindMax(Project3D.LoadTestRecords(DS.Staging(0).LoadTestIndex).PY.P)
                 SU = Math.Max(SU, Pmax)
             End If
@@ -493,7 +493,7 @@ L0:
             MyB.ReverseY = True
 
 
-            MyB.Xtitle = "Compression load P (" & MyInfo.UnitF & ")"
+            MyB.Xtitle = If(MyRes.Fx(MyN) >= 0, "Compression load P (", "Tension load T (") & MyInfo.UnitF & ")"
             ' For example, with a MyHeight of 500, Yo 50 and Ysf 3, this gives 150 px per
             ' settlement unit.
             SF = (MyHeight - Yo) / Ysf
