@@ -35,8 +35,8 @@ Partial Module MOD_PileClass
                     For i = 0 To uB
                         ' The resultant is always non-negative, for example 3 and 4 give 5. In
                         ' this mode each pass therefore lies wholly on one side of the axis.
-                        P(i) = -Math.Sqrt(Math.Pow(W.PYpileRES(i).McapXX, 2) + Math.Pow(W.PYpileRES(i).McapYY, 2))
-                        P1(i) = P(i)
+                        P(i) = -Math.Sqrt(Math.Pow(W.PYpileRES(i).VcapTOP, 2) + Math.Pow(W.PYpileRES(i).VcapTOPYY, 2))
+                        P1(i) = -Math.Sqrt(Math.Pow(W.PYpileRES(i).VcapBOT, 2) + Math.Pow(W.PYpileRES(i).VcapBOTYY, 2))
                     Next
             End Select
             ' The first pass draws the negated values and the second pass below draws them
@@ -63,6 +63,7 @@ Partial Module MOD_PileClass
             End Select
             Draw_Along_Points(g, W, MyG, SCLDraw, Xo, Yo, MyFillBrush, MyPen, Offset, P, P1, Project3D.GeneralInfo.RoundF, Project3D.GeneralInfo.UnitF, False, True, False)
 L0:
+            If MyPen IsNot Nothing Then MyPen.Dispose()
         End Sub
         Public Sub Draw_Pile_LateralSoilReactions(ByRef g As Graphics, ByVal MyN As Integer, ByRef W As StressPoint, ByVal MyG As MODgraphs.GraphSetting, ByVal SCLDraw As Double, ByVal Xo As Double, ByVal Yo As Double, _
                                ByRef MyFillBrush As SolidBrush, ByRef Offset As Double, ByRef OptAxisType As Integer)
@@ -115,6 +116,7 @@ L0:
                 Next
                 Dim MyPen As New Pen(Color.Red, 2)
                 Draw_Along_Points(g, W, MyG, SCLDraw, Xo, Yo, Brushes.Orange, MyPen, Offset, P, P1, Project3D.GeneralInfo.RoundF, Project3D.GeneralInfo.UnitF, False, True)
+                MyPen.Dispose()
             End If
 
 
@@ -381,6 +383,10 @@ L0:
             If Show_MinMaxB = True Then
                 PlotValuesLocalMaximaMin(g, W, MyG, SCLDraw, Xo, Yo, MyFillBrush, MyPen, Offset, VALI, VALJ, iR, MyUnit, OptTypeValSwitch)
             End If
+            myFONT.Dispose()
+            MYBRUSH.Dispose()
+            MYBRUSHSFONDO.Dispose()
+            MyPath10.Dispose()
         End Sub
 
         Public Sub Draw_Along_Points_Perp(ByRef g As Graphics, ByRef W As StressPoint, ByVal MyG As MODgraphs.GraphSetting, ByVal SCLDraw As Double, ByVal Xo As Double, ByVal Yo As Double, _
@@ -439,6 +445,10 @@ L0:
             If Show_MinMaxB = True Then
                 PlotValuesLocalMaximaMin_Perp(g, W, MyG, SCLDraw, Xo, Yo, MyFillBrush, MyPen, Offset, VALI, VALJ, iR, MyUnit, OptTypeValSwitch)
             End If
+            myFONT.Dispose()
+            MYBRUSH.Dispose()
+            MYBRUSHSFONDO.Dispose()
+            MyPath10.Dispose()
 
         End Sub
 
