@@ -28,10 +28,9 @@ Partial Module MOD_PileClass
                     Y1 = Yo + (MyG.Ymax - W.Z(i)) * yScale + Offset * Math.Sin(Ang) * yScale
                     X1 = Xo + (W.X(i) - MyG.Xmin) * xScale - Offset * Math.Cos(Ang) * xScale
                 Else
-                    i = 1
-                    ' Without fill, the path starts on the curve at station 1 instead of on the
-                    ' pile axis, so no leg is drawn from the axis. This needs at least two
-                    ' stations.
+                    i = 0
+                    ' Without fill, the path starts on the curve at station 0 instead of on the
+                    ' pile axis, so no leg is drawn from the axis.
                     Y1 = Yo + (MyG.Ymax - W.Z(i)) * yScale + VALI(i) * SCLDraw * Math.Sin(Ang) + Offset * Math.Sin(Ang) * yScale
                     X1 = Xo + (W.X(i) - MyG.Xmin) * xScale - VALI(i) * SCLDraw * Math.Cos(Ang) - Offset * Math.Cos(Ang) * xScale
                 End If
@@ -70,6 +69,10 @@ Partial Module MOD_PileClass
             Catch ex As Exception
 
             End Try
+            myPath.Dispose()
+            MyTextBrush.Dispose()
+            MyBrush.Dispose()
+            MyFont.Dispose()
 
             ' Labels are drawn even when the diagram itself failed.
             If Show_MinMaxB Then
@@ -102,6 +105,7 @@ Partial Module MOD_PileClass
                                 S = Math.Round(VALI(i), iR) & MyUnit
                                 g.DrawString(S, MyFontSmall, Brushes.Black, Y1, X1)
                             End If
+                            OptAtLeastOne = True
                         End If
                     Next
                     If OptAtLeastOne = False Then
