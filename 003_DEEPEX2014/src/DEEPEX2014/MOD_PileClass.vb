@@ -233,6 +233,9 @@ Partial Public Module MOD_PileClass
             Else
                 MyCap = Array_FindMax(MyRes.FdepthTEN)
                 MyCap = Math.Max(MyCap, MyRes.PultGEOtension(MyN))
+                If MOD_DrawDeepEX2D.DrawMyResults(CInt(MOD_DrawDeepEX2D.DrawResTypeENUM.CapDepth_comp_GEO_ULT)) = True Then
+                    MyCap = Math.Max(MyCap, Array_FindMax(MyRes.FdepthTEN_ULT))
+                End If
                 ' Tension demand is negative, so its magnitude is compared against capacities.
                 MyCap = Math.Max(MyCap, Math.Abs(MyRes.Fx(MyN)))
                 MyTitle = "Tension GEO Cap."
@@ -247,10 +250,10 @@ Partial Public Module MOD_PileClass
             End If
 
             If MOD_DrawDeepEX2D.DrawMyResults(CInt(MOD_DrawDeepEX2D.DrawResTypeENUM.CapDepth_STRUCTURAL)) = True Then
-                MyCap = Math.Max(MyCap, MyRes.PallSTR(MyN))
+                MyCap = Math.Max(MyCap, Math.Abs(MyRes.PallSTR(MyN)))
             End If
             If MOD_DrawDeepEX2D.DrawMyResults(CInt(MOD_DrawDeepEX2D.DrawResTypeENUM.CapDepth_STRUCTURAL_ULT)) = True Then
-                MyCap = Math.Max(MyCap, MyRes.PultSTR(MyN))
+                MyCap = Math.Max(MyCap, Math.Abs(MyRes.PultSTR(MyN)))
             End If
 
             'now assign the xmin/xmax
@@ -299,7 +302,7 @@ Partial Public Module MOD_PileClass
                     End If
                 Loop
             End If
-            GS.Xmax = (Math.Abs((GS.Xmax - GS.Xmin) / GS.MajorGridX) - Int((GS.Xmax - GS.Xmin) / GS.MajorGridX)) * GS.MajorGridX + GS.Xmax
+            GS.Xmax = Math.Ceiling((GS.Xmax - GS.Xmin) / GS.MajorGridX) * GS.MajorGridX + GS.Xmin
 
             GS.XaxisPen = New Pen(Color.Black)
             GS.XaxisPen.Width = 1
@@ -395,6 +398,7 @@ Partial Public Module MOD_PileClass
             End If
 
 1:
+            If TmpY Is Nothing Then Exit Sub
             'plot the demand and design loads
             Dim TestY(1) As Double
             Dim TestX(1) As Double
