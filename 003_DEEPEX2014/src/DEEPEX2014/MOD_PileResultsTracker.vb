@@ -213,14 +213,14 @@ Module MOD_PileResultsTracker
         End Sub
         '
         Sub SetFromUwave(ByRef MyN As Integer, ByRef MyP As Pile, ByRef MyG As GraphSetting, ByRef SCLRESULT As Double, ByRef Xo As Integer, ByRef Yo As Integer, ByRef Offset As Double)
-            If SH Is Nothing Then SH = New TrackGraph("Wave load")
-            If SH.MyDetect Is Nothing Then SH.MyDetect = New DetectionPath(0, 0, 0, 0)
+            If uWave Is Nothing Then uWave = New TrackGraph("Wave load")
+            If uWave.MyDetect Is Nothing Then uWave.MyDetect = New DetectionPath(0, 0, 0, 0)
             Dim NumP As Integer = MyP.MyRes.StressPoints(MyN).Z.GetUpperBound(0) ' Number of points
             Dim xTOP(NumP) As Double
             For I = 0 To NumP
                 xTOP(I) = MyP.MyRes.StressPoints(MyN).uWaveX(I)
             Next
-            SH.SetFromRotatedGraph(SH.MyDetect.GRP, MyP.MyRes.StressPoints(MyN).X, MyP.MyRes.StressPoints(MyN).Z, MyG, SCLRESULT, Xo, Yo, Offset, 2, xTOP)
+            uWave.SetFromRotatedGraph(uWave.MyDetect.GRP, MyP.MyRes.StressPoints(MyN).X, MyP.MyRes.StressPoints(MyN).Z, MyG, SCLRESULT, Xo, Yo, Offset, 2, xTOP)
         End Sub
         '
         Sub SetFromUFlow(ByRef MyN As Integer, ByRef MyP As Pile, ByRef MyG As GraphSetting, ByRef SCLRESULT As Double, ByRef Xo As Integer, ByRef Yo As Integer, ByRef Offset As Double)
@@ -255,6 +255,7 @@ Module MOD_PileResultsTracker
             End If
 
             If MyDrawResults(39) = True Then
+                If Torque.MyDetect.IsDetected(MyX, MyY) = True Then Torque.MyDetect.Draw(g, Drawing.Color.LightSalmon)
             End If
             If MyDrawResults(44) = True Then
                 If tF_shaft.MyDetect.IsDetected(MyX, MyY) = True Then tF_shaft.MyDetect.Draw(g, Drawing.Color.Red)
