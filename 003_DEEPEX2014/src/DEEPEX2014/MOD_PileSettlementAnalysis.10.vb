@@ -97,7 +97,7 @@ Partial Module MOD_PileSettlementAnalysis
                     ' nonzero.
                     gammaB = 1 / tempUserCode.PileR_AASHTO(tempAashto1).Return_TipResist(HRES.MyTipPlate.MySL(MyN).SoilType, tempAashto1)
                     HRES.MyTipPlate.MyXML(MyN).Add_SimpleEqual("AASHTO Safety factor on bearing " & GREEK_GAMMA,
-                                                  "bearing", Math.Round(GammaBearing, 3),
+                                                  "bearing", Math.Round(gammaB, 3),
                                                   " soil " & HRES.MyTipPlate.MySL(MyN).Name)
                 End If
                 '------------------------------------------	
@@ -132,9 +132,10 @@ Partial Module MOD_PileSettlementAnalysis
                         ' after scaling.
                         Dim CompULT As Double = HRES.MyTipPlate.CAPGEOULT(MyN)
                         Dim TensULT As Double = HRES.MyTipPlate.CAPGEOULT_TENS(MyN)
-                        ' CAPGEO was already derived above, so these factors change only the
-                        ' ultimate values, not the returned design value.
+                        ' CAPGEO was already derived above, so the compression factor is also
+                        ' applied to it to keep the returned design value consistent.
                         HRES.MyTipPlate.CAPGEOULT(MyN) *= MyM
+                        HRES.MyTipPlate.CAPGEO(MyN) *= MyM
                         HRES.MyTipPlate.CAPGEOULT_TENS(MyN) *= MyMtensile
                         HRES.MyTipPlate.MyXML(MyN).Add_TwoParameterMultiply("Qtip", "Comp.ULT", Math.Round(CompULT, DS1.ProjectInfo.RoundF), "", "M", "D.Comp", Math.Round(HRES.MyTipPlate.CAPGEOULT(MyN), DS1.ProjectInfo.RoundF), DS1.ProjectInfo.UnitF)
 
