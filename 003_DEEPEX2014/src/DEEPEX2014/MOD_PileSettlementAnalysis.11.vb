@@ -123,7 +123,7 @@ Partial Module MOD_PileSettlementAnalysis
                         ' example, a factor of 0.5 gives gamma 2.
                         GammaBearing_This = 1 / tempUserCode.PileR_AASHTO(1).Return_TipResist(THISSOIL.SoilType, 1)
                         HRES.MyTipPlate.MyXML(MyN).Add_SimpleEqual("AASHTO Safety factor on bearing " & GREEK_GAMMA,
-                                                                   "bearing", CStr(Math.Round(GammaBearing, 3)), " soil " & THISSOIL.Name)
+                                                                   "bearing", CStr(Math.Round(GammaBearing_This, 3)), " soil " & THISSOIL.Name)
                     End If
 
                     HRES.MyTipPlate.CAPGEO(MyN) = HRES.MyTipPlate.CAPGEOULT(MyN) / GammaBearing_This
@@ -256,12 +256,12 @@ Partial Module MOD_PileSettlementAnalysis
                         End If
                         'END CORROSION
 
-                        QbearingEffective = Math.Min(QbearingEffective, H.MyPlates(PreviousPlate).Qs)
+                        QbearingEffective = Math.Min(QbearingEffective, SP.MyPlates(j).CAPSTR(MyN))
                         SP.MyPlates(j).MyXML(MyN).Add_TwoParameterMinComma("Ultimate Plate Capacity Qcomp", "ULT.Crit", "Qstr", "ULT.PL" & j + 1, "Q", "ULT.PL." & j + 1 & ".Comp", Math.Round(QbearingEffective, DS1.ProjectInfo.RoundF), DS1.ProjectInfo.UnitF)
 
                         ' The tension ultimate is capped by the same structural plate capacity as
                         ' compression.
-                        Qbearing_TENSION = Math.Min(Qbearing_TENSION, H.MyPlates(PreviousPlate).Qs)
+                        Qbearing_TENSION = Math.Min(Qbearing_TENSION, SP.MyPlates(j).CAPSTR(MyN))
                         SP.MyPlates(j).MyXML(MyN).Add_TwoParameterMinComma("Ultimate Plate Capacity Qtension", "ULT.Crit", "Qstr", "ULT.PL" & j + 1, "Q", "ULT.PL." & j + 1 & ".Tension", Math.Round(Qbearing_TENSION, DS1.ProjectInfo.RoundF), DS1.ProjectInfo.UnitF)
 
                         ' With AASHTO definitions the per-plate factor replaces the incoming
