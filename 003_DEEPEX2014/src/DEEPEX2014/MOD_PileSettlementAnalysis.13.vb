@@ -138,7 +138,7 @@ Partial Public Class PileAnalysisCalculator
                 If P3.CPTlogs(DS1.CPTindex).FindAveragePHI(Depth, DepthBottom, PHIavg, False, tempUserCode, ST.UndrainedAnalysis) Then MySoil.FR = PHIavg
             End If
             If HA.Soil_EstimateSu_FromSPT Then
-                If P3.CPTlogs(DS1.CPTindex).FindAverageSU(Depth, DepthBottom, SUavg, tempUserCode, ST.UndrainedAnalysis) Then MySoil.c = SUavg
+                If P3.CPTlogs(DS1.CPTindex).FindAverageSU(Depth, DepthBottom, SUavg, tempUserCode, ST.UndrainedAnalysis) Then MySoil.c = SUavg * PHI_Factor
             End If
         End If
 
@@ -371,6 +371,7 @@ Partial Public Class PileAnalysisCalculator
                             MyXL.Add_SimpleEqual(GREEK_ALPHA, "T", Math.Round(AlphaT, 3), " from AASHTO LRFD 12: Fig. 10.7.3.8.6f-7")
                             MyXL.Add_SimpleEqual("N", "q*", Math.Round(NqStar, 3), " from AASHTO LRFD 12: Fig. 10.7.3.8.6f-8 (after Hannigan 2006, Bowles 1977)")
                             Dim QtipNorlund As Double = AlphaT * NqStar * SVE_Fac
+                            Qult = QtipNorlund
                         End If
                     End If
             End Select
