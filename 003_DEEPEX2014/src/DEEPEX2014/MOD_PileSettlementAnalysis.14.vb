@@ -18,7 +18,7 @@ Partial Module MOD_PileSettlementAnalysis
             Dim f_UT_SK_1 As Double
             Dim P_TIP As Double
             Dim f1, f2 As Double
-            Dim SuccessRate As Double
+            Dim SuccessRate, SuccessRateTens As Double
 
             FRI = SoilAt_XYZ(MyN, P.X, P.Z, DS1, MyB, MySoils, tempUserCode, False, UseCustomLineMode, False, False, P3.Slabs, P3, 0)
 
@@ -62,7 +62,7 @@ Partial Module MOD_PileSettlementAnalysis
 
             ' Tension passes -dist, so the search runs upward from the plate, the reverse of
             ' compression. Q1T is ByRef, so the caller also receives the tension capacity.
-            Q1T = SPTrec.GetLowBearingPressure(MyN, DS1, ST, MyB, MySoils, tempUserCode, SPTbearingAssume, P.Z, P.X, 2, -dist, UseCustomLineMode, True, f1, f2, P.MyNSPT_TENS(MyN), MyXL, SP.PileInstallMethod, SuccessRate, HA, P3)
+            Q1T = SPTrec.GetLowBearingPressure(MyN, DS1, ST, MyB, MySoils, tempUserCode, SPTbearingAssume, P.Z, P.X, 2, -dist, UseCustomLineMode, True, f1, f2, P.MyNSPT_TENS(MyN), MyXL, SP.PileInstallMethod, SuccessRateTens, HA, P3)
 
 
             ' With no positive vertical stress, both capacities are zeroed. f_UT_SK_1 then stays 0

@@ -24,7 +24,7 @@ Partial Module MOD_PileSettlementAnalysis
             Q1T = 0.0#
             Dim Q1 As Double
             Dim S1 As MODsoils.Soil
-            Dim Co, PhiRAD, unless_SVE, FZ As Double
+            Dim Co, PhiRAD, unless_SVE, unless_SVE_T, FZ As Double
             Dim conv As Double = 1000.0#
             Dim conv2 As Double = 12
             ' Unit systems below 2 keep the default factors of 1000 and 12.
@@ -68,7 +68,7 @@ Partial Module MOD_PileSettlementAnalysis
             MyXL.Add_SimpleText("For tension: Examine SPT blow counts from El. " & Math.Round(P.Z, 3) & DS1.ProjectInfo.UnitL & " to El. " & Math.Round(P.Z + BB, 3) & DS1.ProjectInfo.UnitL)
             ' The negative BB examines the zone above the plate for tension, while the positive BB
             ' looks below for compression.
-            Q1T = SPTrec.GetLowBearingPressure(StagIndex, DS1, ST, MyB, MySoils, tempUserCode, SPTbearingAssume, P.Z, P.X, 2.0#, -BB, UseCustomLineMode, False, PSTG_T, GSTG_T, P.MyNSPT_TENS(MyN), MyXL, SP.PileInstallMethod, unless_SVE, HA, P3)
+            Q1T = SPTrec.GetLowBearingPressure(StagIndex, DS1, ST, MyB, MySoils, tempUserCode, SPTbearingAssume, P.Z, P.X, 2.0#, -BB, UseCustomLineMode, False, PSTG_T, GSTG_T, P.MyNSPT_TENS(MyN), MyXL, SP.PileInstallMethod, unless_SVE_T, HA, P3)
             ' A zero or negative effective stress zeroes both capacities, which also avoids
             ' dividing by zero. QN then stays 0.
             If Sve1 > 0.0# Then
