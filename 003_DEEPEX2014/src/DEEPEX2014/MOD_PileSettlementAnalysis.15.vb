@@ -376,10 +376,12 @@ Partial Module MOD_PileSettlementAnalysis
             MyXL.Add_TwoParameterMultiply("Q", MyDES & ".ULT.Tension", "q", "tension.ULT", "A", "PL", Math.Round(Q1T, 3), DS1.ProjectInfo.UnitS)
             'assigning and updating the soil properties
             If HA.Soil_EstimateE_FromSPT = True Then
+                If ESSEsoil <= 0 Then ESSEsoil = EsoilCinitial
                 P.Esoil(MyN) = ESSEsoil
                 ' When an initial E is positive, G is scaled by the same ratio as the new E to the
                 ' initial E.
                 If EsoilCinitial > 0 Then
+                    G50_Cinitial = EsoilCinitial / (2 * (1 + tempS.v))
                     P.Gsoil(MyN) = G50_Cinitial * ESSEsoil / EsoilCinitial
                 Else
                     ' The isotropic elastic relation is used here. For example, E = 30000 and v =
