@@ -102,6 +102,7 @@ Namespace DEEPEX2014
                             Dim tempOrinalCompValue As Double = HRES.MyTipPlate.CAPGEOULT(MyN)
                             Dim tempOrinalTenValue As Double = HRES.MyTipPlate.CAPGEOULT_TENS(MyN)
                             HRES.MyTipPlate.CAPGEOULT(MyN) *= MInstallPL
+                            HRES.MyTipPlate.CAPGEO(MyN) *= MInstallPL
                             HRES.MyTipPlate.CAPGEOULT_TENS(MyN) *= MInstallPlTension
                             HRES.MyTipPlate.MyXML(MyN).Add_TwoParameterMultiply("Qtip", "Comp.ULT", Math.Round(tempOrinalCompValue, DS1.ProjectInfo.RoundF), , "M", "D.Comp", Math.Round(HRES.MyTipPlate.CAPGEOULT(MyN), DS1.ProjectInfo.RoundF), DS1.ProjectInfo.UnitF)
                         End If
