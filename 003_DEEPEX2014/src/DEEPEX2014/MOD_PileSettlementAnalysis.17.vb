@@ -156,7 +156,7 @@ Partial Module MOD_PileSettlementAnalysis
                 End If
                 If HA.Soil_EstimateSu_FromSPT = True Then
                     If P3.CPTlogs(DS1.CPTindex).FindAverageSU(ESP, TipESP, myk, tempUserCode, ST.UndrainedAnalysis) = True Then
-                        NOCR_Soil.c = myk
+                        NOCR_Soil.c = myk * convC
                     End If
                 End If
             End If
@@ -354,7 +354,8 @@ Partial Module MOD_PileSettlementAnalysis
                             MyXL.Add_MergeGeneric("q", "ult", eq4, Eq1, eq2, eq5, Math.Round(Soil_nominal_capacity, DS1.ProjectInfo.RoundF).ToString, DS1.ProjectInfo.UnitS & " (FHWA GEC10)")
                         End If
                     Case 5       'case 5: Norlund
-                        ' Case 5 capacity uses the general expression without the D-gamma term.
+                        ' Case 5 capacity starts from the general expression without the D-gamma term.
+                        ' The Norlund tip pressure replaces it when the Norlund factors are evaluated.
                         Soil_nominal_capacity = 9 * kPa + nOCR * (nQsoil - 1) * V_Sve
                         Dim Norlund_alpha As Double     'Norlund_alpha     Norlund factor    unitless
                         Dim Norlund_phiMIN As Double    'Norlund_phiMIN   Minimum Norlund friction angle    degree
@@ -378,6 +379,7 @@ Partial Module MOD_PileSettlementAnalysis
                                 MyXL.Add_SimpleEqual(GREEK_ALPHA, "T", Math.Round(Norlund_alpha, 3).ToString, " from AASHTO LRFD 12: Fig. 10.7.3.8.6f-7")
                                 MyXL.Add_SimpleEqual("N", "q*", Math.Round(NorlundPhiTemp, 3).ToString, " from AASHTO LRFD 12: Fig. 10.7.3.8.6f-8 (after Hannigan 2006, Bowles 1977)")
                                 Norlund_qPp = Norlund_alpha * NorlundPhiTemp * V_Sve
+                                Soil_nominal_capacity = Norlund_qPp
                             End If
                         End If
                 End Select
