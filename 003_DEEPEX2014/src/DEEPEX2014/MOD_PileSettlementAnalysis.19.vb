@@ -328,6 +328,7 @@ Namespace DEEPEX2014
                 Else
                     ' No valid CPT window, so the user compression value is used unchanged.
                     Qt = QcompInitial
+                    Esoil = EsoilCinitial
                 End If
 
                 With CPTrec
@@ -390,11 +391,12 @@ Namespace DEEPEX2014
                 MyXL.Add_TwoParameterMultiply("Q", MyDES & ".ULT.Comp", "q", "comp.ULT", "A", "PL", Math.Round(Qt, 3), DS1.ProjectInfo.UnitS)
                 MyXL.Add_TwoParameterMultiply("Q", MyDES & ".ULT.Tension", "q", "tension.ULT", "A", "PL", Math.Round(Q1T, 3), DS1.ProjectInfo.UnitS)
 
-                ' Esoil is set only from CPT samples, so it is still zero here when no tip window
+                ' Esoil is set from CPT samples, or from the initial value when no tip window
                 ' was found.
                 If HA.Soil_EstimateE_FromSPT Then
                     P.Esoil(MyN) = Esoil
                     If EsoilCinitial > 0.0# Then
+                        Gsoil = EsoilCinitial / (2 * (1 + MyS.v))
                         P.Gsoil(MyN) = Gsoil * Esoil / EsoilCinitial
                     Else
                         ' Elastic relation G = E / (2(1+ν)); E = 30000 and ν = 0.3 give about
