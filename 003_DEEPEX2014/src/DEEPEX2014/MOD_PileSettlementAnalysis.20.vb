@@ -67,11 +67,10 @@ Namespace DEEPEX2014
                 Dim GWdepth As Double = WaterGW(DS)
 
                 'pile base stress
+                Tbase = P3.GetWaterElevation(HP.X, HP.Y, MyN, DS)
                 If OptionLimitSVEtoTopOfPile Then
-                    ' Tbase, the water elevation, is set only on this path and is reused for every
-                    ' point in the loop.
+                    ' Tbase, the water elevation, is reused for every point in the loop.
                     i = 0
-                    Tbase = P3.GetWaterElevation(HP.X, HP.Y, MyN, DS)
                     UHydrostatic = Water_Uhydrostatic(Tbase, STRP.Z(i), GWdepth)
                     downDragStron = SVE_BASE_BORING(STRP.Z(i), Tbase, UHydrostatic, MyB1, True, MySoils, DS.ProjectInfo, GWdepth)
                 End If
@@ -367,7 +366,7 @@ Namespace DEEPEX2014
                             STRP.tf_cylinder(m) = 0
                         Next
                     End If
-                    If MyLtoSetTop < STRP.X.GetUpperBound(0) Then
+                    If MyLtoSetTop <= STRP.X.GetUpperBound(0) Then
                         For m = MyLtoSetTop To STRP.X.GetUpperBound(0)
                             STRP.tf_cylinder(m) = 0
                         Next
