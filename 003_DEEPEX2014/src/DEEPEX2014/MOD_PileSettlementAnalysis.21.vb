@@ -110,7 +110,7 @@ Partial Module MOD_PileSettlementAnalysis
                 Z_iter_shaft = Z_iter_shaft + Tau
                 PassPtoPYresponse(PYshaft(nPoint), Tau, nStepPlate, 0.99, False, 0)
                 Es = MODsoils.SoilModel_ReturnE(HRES.StressPoints(MyN).SL(i), HRES.StressPoints(MyN).SVeff(i - 1), True)
-                Gs = Es / 2 * (1 + HRES.StressPoints(MyN).SL(i).v)
+                Gs = Es / (2 * (1 + HRES.StressPoints(MyN).SL(i).v))
                 ' Segments with no friction keep only the curve from PassPtoPYresponse.
                 If Tau > 0 Then
                     D11 = HRES.StressPoints(MyN).D_Shaft(i)
@@ -335,7 +335,7 @@ Partial Module MOD_PileSettlementAnalysis
 
                 PassPtoPYresponse(PYshaft(nPoint), Tau, nStepPlate, 0.99, False, 0)
                 Es = MODsoils.SoilModel_ReturnE(HRES.StressPoints(MyN).SL(i), HRES.StressPoints(MyN).SVeff(i - 1), False)
-                Gs = Es / 2 * (1 + HRES.StressPoints(MyN).SL(i).v)
+                Gs = Es / (2 * (1 + HRES.StressPoints(MyN).SL(i).v))
                 If Tau > 0 Then
                     If fGroutedShaft Then
                         A_DW = Return_ShaftGroutDiameterAtPoint(HRES.StressPoints(MyN), i, H, DS1, HP)
@@ -525,7 +525,7 @@ Partial Module MOD_PileSettlementAnalysis
 
                 ' Shaft segments above the last plate still add their springs before the free
                 ' length.
-                If j < Mpile Then
+                If j <= Mpile Then
                     jPile = Mpile
 
                     Pplate = IterateShaftSprings_P(PpreviousY, y, PYshaft, kShaft, j, jPile, yNew)

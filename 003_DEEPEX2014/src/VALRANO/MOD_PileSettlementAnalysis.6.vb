@@ -166,7 +166,7 @@ Namespace DEEPEX2014
                     ' stiffness entry stays 0 unless myF is positive.
                     If (dp > 0) Then
                         EIs = SoilModel_ReturnE(HRES.StressPoints(MyN).SL(i), HRES.StressPoints(MyN).SVeff(i - 1), False)
-                        G = EIs / 2 * (1 + HRES.StressPoints(MyN).SL(i).v)
+                        G = EIs / (2 * (1 + HRES.StressPoints(MyN).SL(i).v))
 
                         ' ShaftConverged is True only for cylinder segments. Those take their
                         ' diameter from D_Cylinder(k), indexed by the reversed counter k rather
@@ -349,7 +349,7 @@ Namespace DEEPEX2014
                     PassPtoPYresponse(PYs(k), dp, NpyValues_Tip, 0.99, False, 0)
                     If (dp > 0) Then
                         EIs = SoilModel_ReturnE(HRES.StressPoints(MyN).SL(i), HRES.StressPoints(MyN).SVeff(i - 1), False)
-                        G = EIs / 2 * (1 + HRES.StressPoints(MyN).SL(i).v)
+                        G = EIs / (2 * (1 + HRES.StressPoints(MyN).SL(i).v))
 
                         ' Unlike compression, the grout diameter is used here only for a grouted
                         ' shaft with limited grout length. An external pipe alone falls back to

@@ -81,7 +81,7 @@ Partial Module MOD_PileSettlementAnalysis
 
                 ' Picks up the springs beyond the last plate, or the whole shaft when there is
                 ' only one plate.
-                If i1 < nSHAFT Then
+                If i1 <= nSHAFT Then
                     i2 = nSHAFT
                     Ptop = IterateShaftSprings_P(Pbot, yIN, PYshaft, kShaft, i1, i2, yOUT)
                     Pbot = Ptop
@@ -255,7 +255,7 @@ Partial Module MOD_PileSettlementAnalysis
                     Next
                 End If
 
-                If i1 < nSHAFT Then
+                If i1 <= nSHAFT Then
                     i2 = nSHAFT
                     Ptop = IterateShaftSprings_P(Pbot, yIN, PYshaft, kShaft, i1, i2, yOUT)
                     Pbot = Ptop
