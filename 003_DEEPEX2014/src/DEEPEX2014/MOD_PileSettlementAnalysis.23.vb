@@ -145,9 +145,8 @@ Partial Module MOD_PileSettlementAnalysis
                 MyXL.Add_SimpleEqual("F", "tension", Math.Round(-MyAxlLoads.TotalLoadZcomp(MyN), DS.ProjectInfo.RoundF), DS.ProjectInfo.UnitF)
                 PassLoadToBeamLoad(MyAxlLoads, BLD, MyN, True)
             End If
-            ' UseWallFS is read at stage MyN, but the factor comes from the clamped stage
-            ' MyCurStage.
-            If SteelCodes(DS.SteelCodeIndex).IsLRFD And DS.Staging.Item(0).S(MyN).UseWallFS Then
+            ' UseWallFS and the factor are both read from the clamped stage MyCurStage.
+            If SteelCodes(DS.SteelCodeIndex).IsLRFD And DS.Staging.Item(0).S(MyCurStage).UseWallFS Then
                 LF = DS.Staging.Item(0).S.Item(MyCurStage).FS_STR_Wall
                 Call MultiplyBeamLoadsByFactor(BLD, LF)
                 MyXL.Add_SimpleEqual("Multiply loads by load factor LF", "user", Math.Round(LF, 3), " since design code is LRFD")
