@@ -295,7 +295,7 @@ Partial Module MOD_PileSettlementAnalysis
 
                 B.Ixx = pInertia + H.I
                 B.Iyy = B.Ixx
-                B.J = Sqrt(B.Ixx ^ 2.0 + B.Iyy ^ 2.0)
+                B.J = B.Ixx + B.Iyy
                 ' The section modulus uses the outer pipe diameter. Zxx is never below Sxx.
                 B.Sxx = B.Ixx / (0.5 * pD)
                 B.Syy = B.Sxx
@@ -411,13 +411,16 @@ Partial Module MOD_PileSettlementAnalysis
                     B.A = H.A + pA
                     B.A += (((PI / 4.0) * (pD - 2.0 * pT) ^ 2.0) - H.A) * H.Ec / B.E
                     B.Ixx = pInertia + H.I
-                Else 'there is no concrete consideration for helical shaft or external pipe has no thickness
+                ElseIf pT = 0.0 Then
+                    B.A = H.A
+                    B.Ixx = H.I
+                Else 'there is no concrete consideration for helical shaft
                     B.A = pA
                     B.Ixx = pInertia
                 End If
 
                 B.Iyy = B.Ixx
-                B.J = Math.Sqrt(B.Ixx ^ 2.0 + B.Iyy ^ 2.0)
+                B.J = B.Ixx + B.Iyy
                 B.Sxx = B.Ixx / (0.5 * pD)
                 B.Syy = B.Sxx
                 B.Zxx = Math.Max(B.Sxx, H.ExternalPipe.Zxx)
@@ -435,7 +438,7 @@ Partial Module MOD_PileSettlementAnalysis
                     If OptConsiderConcrete Then
                         Dim AC As Double = (PI / 4.0) * (H.Dp - (H.Tp * 2.0)) ^ 2.0
                         'consider only concerete on steel section
-                        B.A = H.A + AC
+                        B.A = H.A + AC * H.Ec / B.E
 
                     End If
                 End If
