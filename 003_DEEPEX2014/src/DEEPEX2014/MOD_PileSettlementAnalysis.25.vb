@@ -188,7 +188,7 @@ Partial Module MOD_PileSettlementAnalysis
                     ' The larger of the two totals governs. For example, 1000 with external steel
                     ' against 1100 from the cased concrete gives 1100.
                     Pcap = Max(Pcap, PcapGeo)
-                    MyXML.Add_TwoParameterMaxComma("Structural capacity set as R", "STR.CAPf", "R", "STR.CAP", "R", "STR.CAP.INC", Round(Pcap, MyI.RoundF).ToString, MyI.UnitFy)
+                    MyXML.Add_TwoParameterMaxComma("Structural capacity set as R", "STR.CAPf", "R", "STR.CAP", "R", "STR.CAP.INC", Round(Pcap, MyI.RoundF).ToString, MyI.UnitF)
                 End If
             End If
 
