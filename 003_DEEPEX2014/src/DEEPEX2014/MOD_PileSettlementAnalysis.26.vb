@@ -550,7 +550,7 @@ Partial Module MOD_PileSettlementAnalysis
             D *= DS.ProjectInfo.ConvDX
             For i As Integer = 0 To iend
                 If STRP.SL(i).qC >= 0 Then
-                    Length -= STRP.Z(i)
+                    Length = STRP.Z(Y) - STRP.Z(i)
 
                     STRP.tf_shaft(i) = EFmethod.Returnfs(STRP.SL(i).qS, STRP.SL(i).qC, DS.ProjectInfo, HA.CPT_fs_PercentToUpper, Length, D)
 
