@@ -75,7 +75,7 @@ Partial Module MOD_PileSettlementAnalysis
                     If SP.Tgalvanize > 0 Then
                         If SP.ProtectionType = 0 Then
                             TlossGalvanize = ThicknessLoss_AASHTO_Galvanizing(HA.TimeDesign, MyI)
-                            If TlossGalvanize > SP.Tgalvanize Then
+                            If TlossGalvanize > Tgalv * 2 Then
                                 ' OK this is no longer limited by asphalt coating
 
                                 'CONVERT TO FORMER SCALE
@@ -239,9 +239,9 @@ Partial Module MOD_PileSettlementAnalysis
                 Case 1 'organic coating
                     TH = 40 * (timeDes) ^ 0.8
                 Case 2
-                    ' Type 2 needs timeDes of at least 16. Below that, a negative base raised to
-                    ' 0.8 gives NaN.
-                    TH = 40 * (timeDes - 16) ^ 0.8 'BBtest
+                    ' Type 2 starts corroding 16 years late. The clamp keeps the time at 0 for
+                    ' design lives under 16.
+                    TH = 40 * Math.Max(0, timeDes - 16) ^ 0.8 'BBtest
             End Select
 
             TH *= ConvertFactorThicknessLossToProperUnits(MyI)
