@@ -252,7 +252,7 @@ Partial Module MOD_PileSettlementAnalysis
                     ALL_STR_FAC = 1 / HA.MyTB.AllSTR
                     If DS.Staging(0).S(MyN).UseWallFS = True Then MyXL.Add_SimpleEqual("Safety factor for structural design FS", "STR", System.Math.Round(ALL_STR_FAC, 3), " used with ultimate codes only")
                     RES.PallSTR(MyN) = AxialCapacityWithPileSTRcode_NH_DES(SP, TensionIsTrue, ConcreteCodes(DS.ConcCodeIndex), SteelCodes(DS.SteelCodeIndex), DS.ProjectInfo, MOD_TimberDesign.TimberCodes(DS.TimberCodeIndex), True, ALL_STR_FAC, P3)
-                    MyXL.Add_SimpleEqual(Mod_Math.GREEK_ALPHA, "DES.STR", System.Math.Round(MyAlpha, 3), " design stress factor for structural section.")
+                    MyXL.Add_SimpleEqual(Mod_Math.GREEK_ALPHA, "DES.STR", System.Math.Round(HA.MyTB.AllSTR, 3), " design stress factor for structural section.")
                 End If
                 If HA.UseMobAxialForSTRcheckAxial = True Then MyXL.Add_SimpleText("End of preliminary structural capacity calculations.")
 

@@ -132,7 +132,7 @@ Partial Module MOD_PileSettlementAnalysis
                 'this should set preliminary pile strength based on code compliance
                 index = DS.Staging(0).S(j).PileSTRcode
                 If (index >= 0) Then
-                    MyXL.Add_SimpleText("Allowable stress factor selected according to building code: " & PileSTRCodes(HA.PileSTRcode).Decribe)
+                    MyXL.Add_SimpleText("Allowable stress factor selected according to building code: " & PileSTRCodes(index).Decribe)
                     RES.PallSTR(MyN) = AxialCapacityWithPileSTRcode_NH(SP, MyN, quasi, PileSTRCodes(index), DS.ProjectInfo, MyXL, False, RES, P3.Timber, P3.Concrete, P3.RebarSteel, P3.NonHelicalSections, HA)
                     MyXL.Add_SimpleEqual("P", "DES.CAP.STR.1", Math.Round(RES.PallSTR(MyN), DS.ProjectInfo.RoundF), DS.ProjectInfo.UnitF)
                 Else
@@ -143,7 +143,7 @@ Partial Module MOD_PileSettlementAnalysis
                     If DS.Staging(0).S(j).UseWallFS Then MyXL.Add_SimpleEqual("Safety factor for structural design FS", "STR", Math.Round(Fs, 3), " used with ultimate codes only")
 
                     RES.PallSTR(MyN) = AxialCapacityWithPileSTRcode_NH_DES(SP, quasi, MOD_Concrete.ConcreteCodes(DS.ConcCodeIndex), MOD_SteelCodes.SteelCodes(DS.SteelCodeIndex), DS.ProjectInfo, TimberCodes(DS.TimberCodeIndex), True, Fs, P3)
-                    MyXL.Add_SimpleEqual(GREEK_ALPHA, "DES.STR", Math.Round(FSdesign, 3), " design stress factor for structural section.")
+                    MyXL.Add_SimpleEqual(GREEK_ALPHA, "DES.STR", Math.Round(HA.MyTB.AllSTR, 3), " design stress factor for structural section.")
                 End If
                 If HA.UseMobAxialForSTRcheckAxial Then
                     MyXL.Add_SimpleText("End of preliminary structural capacity calculations.")
