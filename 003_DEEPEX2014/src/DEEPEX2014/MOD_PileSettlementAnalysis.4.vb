@@ -226,8 +226,8 @@ Partial Module MOD_PileSettlementAnalysis
                 RFt = Abs(RFt)
             End If
             ' Zdepth grows with counter, so the first index passing both checks is the shallowest
-            ' adequate depth in 0 to l. The loop reuses counter.
-            For counter = 0 To l
+            ' adequate depth among all stored depths. The loop reuses counter.
+            For counter = 0 To RES.Zdepth.GetUpperBound(0)
 
                 If RES.FdepthCOMP(counter) >= RFc And RES.FdepthTEN(counter) >= RFt Then
                     'THIS IS not an IF FOR EACH DEPTH, BUT AN IF TO FIND THE INTERSECTION DEPTH BETWEEN DEMAND AND CAPACITY
@@ -342,15 +342,15 @@ NEXTPROCEDURE:
                                 Dim Ls As New Lsection(3, 0)
                                 Ls.Li = 0
                                 Ls.dL = 0.1 * (L1 + L2 - (originalLi((count - 1)).Lf - originalLi((N - 1)).Lf))
-                                Ls.Lf = 0.1 * (L1 + L2) - (originalLi((count - 1)).Lf - originalLi((N - 1)).Lf)
+                                Ls.Lf = 0.1 * (L1 + L2 - (originalLi((count - 1)).Lf - originalLi((N - 1)).Lf))
                                 Ls.NonHelicalIndex = originalLi(originalLi((N - 1)).PreviousSection).NonHelicalIndex
                                 Ls.IsTampered = False
                                 Ls.PreviousSection = 0
                                 pile.Li.Add(Ls)
 
                                 Ls = New Lsection(3, 0)
-                                Ls.Li = 0.1 * (L1 + L2) - (originalLi((count - 1)).Lf - originalLi((N - 1)).Lf)
-                                Ls.dL = L1 + L2 - (originalLi((count - 1)).Lf - originalLi((N - 1)).Lf)
+                                Ls.Li = 0.1 * (L1 + L2 - (originalLi((count - 1)).Lf - originalLi((N - 1)).Lf))
+                                Ls.dL = 0.9 * (L1 + L2 - (originalLi((count - 1)).Lf - originalLi((N - 1)).Lf))
                                 Ls.Lf = L1 + L2 - (originalLi((count - 1)).Lf - originalLi((N - 1)).Lf)
                                 Ls.NonHelicalIndex = originalLi(N - 1).NonHelicalIndex
                                 Ls.IsTampered = originalLi(N - 1).IsTampered
@@ -536,8 +536,8 @@ line:
         End Function
         ''' <summary>
         ''' Trapezoidal integration of tf_shaftForTorque along the stress-point polyline. Example:
-        ''' points 2 apart with values 10 and 14 give 2 × (10 + 14) / 2 = 24. Fewer than two points
-        ''' return 0. Unlike the overload, the sum is not multiplied by the perimeter.
+        ''' points 2 apart with values 10 and 14 sum to 2 × (10 + 14) / 2 = 24. Fewer than two points
+        ''' return 0. As in the overload, the sum is multiplied by the shaft perimeter π·dto.
         ''' </summary>
         Public Function Return_ShaftForTorqueGEO(ByRef H As Helical_Anchor, ByRef DS As DesignSection, ByRef SP As StressPoint) As Double
             'determines the capacity of a helical pile shaft based on structural capacity only, geotechnical capacity of the shaft is included in other subroutines for the shaft embedment is crucial here
@@ -556,6 +556,7 @@ line:
                 Return_ShaftForTorqueGEO += PtanCap
 
             Next
+            Return_ShaftForTorqueGEO = Return_ShaftForTorqueGEO * dto * PI
         End Function
         ''' <summary>
         ''' Same integration, stopped at the first point farther than Llimit in a straight line from
