@@ -237,11 +237,15 @@ Partial Module MOD_PileSettlementAnalysis
                 HRES.FXcylinderGEO_Tension(MyN) = HRES.FXcylinderGEO_ULT(MyN) * PHI_tAASHTO
                 '
                 HRES.FXcylinderMethod(MyN) = HRES.FXcylinderGEO(MyN) + HRES.FXshaftCylinderGEO(MyN) + HP.MyPlates(0).CAPGEO(MyN) + HRES.MyTipPlate.CAPGEO(MyN)
-                HRES.FXcylinderMethod_Tension(MyN) = HRES.FXcylinderGEO_Tension(MyN) + HRES.FXshaftCylinderGEOtension(MyN) + HP.MyPlates(indexPlateTop).CAPGEO(MyN)
+                HRES.FXcylinderMethod_Tension(MyN) = HRES.FXcylinderGEO_Tension(MyN) + HRES.FXshaftCylinderGEOtension(MyN) + HP.MyPlates(indexPlateTop).CAPGEO_TENS(MyN)
                 HRES.FXshaftGEO(MyN) = HRES.FXshaftGEO_ULT(MyN) * PHI_gAASHTO
                 HRES.FXshaftTensionGEO(MyN) = HRES.FXshaftGEO_ULT(MyN) * PHI_tAASHTO
                 HRES.FXindividualPlate(MyN) = sumPLATES + HRES.FXshaftGEO(MyN) + HRES.MyTipPlate.CAPGEO(MyN)
-                HRES.FXindividualPlateTension(MyN) = sumPLATES + HRES.FXshaftTensionGEO(MyN)
+                HRES.FXindividualPlateTension(MyN) = sumPLATEStension + HRES.FXshaftTensionGEO(MyN)
+                If Not IsCylinder Then
+                    HRES.FXcylinderMethod(MyN) = HRES.FXindividualPlate(MyN) + 0.001
+                    HRES.FXcylinderMethod_Tension(MyN) = HRES.FXindividualPlateTension(MyN) + 0.001
+                End If
             End If
             '
             'Determine the critical capacity in compression and tension and set the static strength value:
