@@ -114,9 +114,15 @@ Partial Module MOD_PileSettlementAnalysis
                 MyZ = MODwater.Water_EL(MyN, STRP.X(I), DS, dummy, DS.Staging(0).S(MyN))
                 U = MODwater.Water_UatXYZ(MyN, DS, STRP.X(I), STRP.Z(I), 0.0, DS.ProjectInfo)
 
-                ' This uses MyB1 as given, without the custom-line or zone adjustments applied to
-                ' each point's boring.
-                SVabove = MOD_DeepCalculator.SVE(P3.Slabs, MyN, STRP.X(I), STRP.Z(I), MyZ, U, MyB1, True, MyU, MySoils, DS, True, False, SoilCodes(0), False, P3)
+                ' This uses a copy of MyB1 with the same custom-line and zone adjustments applied
+                ' to each point's boring.
+                Dim B0 As New Boring(False)
+                MyB1.CopyTo(B0, False, False)
+                If UseCustomLineMode = True Then
+                    DS.LayerLines(0).GenerateEquivalentBoringAtX(MyN, STRP.X(I), DS, B0, MySoils, P3)
+                End If
+                If DS.SoilZones.Count > 0 Then SoilZone.AdjustBoringForZones(B0, MyN, STRP.X(I), MySoils, DS.SoilZones)
+                SVabove = MOD_DeepCalculator.SVE(P3.Slabs, MyN, STRP.X(I), STRP.Z(I), MyZ, U, B0, True, MyU, MySoils, DS, True, False, SoilCodes(0), False, P3)
 
             End If
 
@@ -159,9 +165,9 @@ Partial Module MOD_PileSettlementAnalysis
                         ' the water elevation implied by U at this point. For example, a head of 2
                         ' above a Z of 10 gives 12.
                         SVrecal = STRP.Z(I) + U / (DS.Staging(0).Water.g * DS.ProjectInfo.ConvG)
-                        SVabsolute_adjusting = MOD_DeepCalculator.SVE(P3.Slabs, MyN, STRP.X(I), STRP.Z(0), SVrecal, U, B2, True, MyU, MySoils, DS, True, False, SoilCodes(0), False, P3)
+                        SVabsolute_adjusting = MOD_DeepCalculator.SVE(P3.Slabs, MyN, STRP.X(I), STRP.Z(0), SVrecal, U_belowPile, B2, True, MyU, MySoils, DS, True, False, SoilCodes(0), False, P3)
 
-                        STRP.SVeff(I) = MOD_DeepCalculator.SVE(P3.Slabs, MyN, STRP.X(I), STRP.Z(I), SVrecal, U_belowPile, B2, True, MyU, MySoils, DS, True, False, SoilCodes(0), False, P3) - SVabsolute_adjusting
+                        STRP.SVeff(I) = MOD_DeepCalculator.SVE(P3.Slabs, MyN, STRP.X(I), STRP.Z(I), SVrecal, U, B2, True, MyU, MySoils, DS, True, False, SoilCodes(0), False, P3) - SVabsolute_adjusting
                     End If
                     ' Total stress is effective stress plus pore pressure.
                     STRP.SVtot(I) = STRP.SVeff(I) + U
@@ -186,6 +192,7 @@ Partial Module MOD_PileSettlementAnalysis
 
             Catch ex As Exception
                 Dim q33 = I
+                Throw
             End Try
         End Sub
 
@@ -534,17 +541,17 @@ Partial Module MOD_PileSettlementAnalysis
                 Dim Xposleft = myVal.X + FacingForward * 0.1
                 Dim XNegleft = myVal.X - FacingForward * 0.1
                 If STRP.SVeff(j) > 0 Or STRP.c(j) > 0 Then
-                    Xposleft = myVal.X + FacingForward * (myVal.Y - STRP.Z(j)) * Math.Tan((Math.PI / 4.0) - (STRP.fr(MyN) / 2.0))
-                    XNegleft = myVal.X - FacingForward * (myVal.Y - STRP.Z(j)) * Math.Tan((Math.PI / 4.0) - (STRP.fr(MyN) / 2.0))
+                    Xposleft = myVal.X + FacingForward * (myVal.Y - STRP.Z(j)) * Math.Tan((Math.PI / 4.0) - (STRP.fr(j) * Math.PI / 180.0 / 2.0))
+                    XNegleft = myVal.X - FacingForward * (myVal.Y - STRP.Z(j)) * Math.Tan((Math.PI / 4.0) - (STRP.fr(j) * Math.PI / 180.0 / 2.0))
                 End If
                 STRP.MySurfaceAng(j) = FacingForward * DS.ReturnSurfaceAngleAtX(MyN, myVal.X, Xposleft, P3)
                 ' The negative-side angle has its sign flipped and feeds Ka. The positive-side
                 ' angle is stored in MySurfaceAng and feeds Kp.
                 mysurface_angle = -FacingForward * DS.ReturnSurfaceAngleAtX(MyN, myVal.X, XNegleft, P3)
 
-                STRP.KaLat(j) = MODsoils.Coulomb_Ka(STRP.fr(MyN) * Math.PI / 180.0, signAngleRadians, mysurface_angle, 0.0, True, False)
+                STRP.KaLat(j) = MODsoils.Coulomb_Ka(STRP.fr(j) * Math.PI / 180.0, signAngleRadians, mysurface_angle, 0.0, True, False)
 
-                STRP.KpLat(j) = Coulomb_Kp(STRP.fr(MyN) * Math.PI / 180.0, STRP.MySurfaceAng(j), myradians, 0.0, True, False, 0.0, 0.0)
+                STRP.KpLat(j) = Coulomb_Kp(STRP.fr(j) * Math.PI / 180.0, STRP.MySurfaceAng(j), myradians, 0.0, True, False, 0.0, 0.0)
 
             Next
 
