@@ -23,9 +23,9 @@ Partial Module MOD_PileSettlementAnalysis
                 ' m2 is the pile line's slope from its head at (HP.X, HP.Z). Whether the pile head
                 ' lies behind the wall decides which side of the stage profile is searched.
                 Dim m2 As Double = Math.Tan(HP.Angle * Math.PI / 180)
-                Dim MyIndex As Integer = DS.GetWallIndexAtX(ANX.X)
+                Dim MyIndex As Integer = DS.GetWallIndexAtX(HP.X)
                 Dim IsBehindWall As Boolean = True
-                If ANX.X > DS.Staging(MyIndex).MyWall.X Then IsBehindWall = False
+                If HP.X > DS.Staging(MyIndex).MyWall.X Then IsBehindWall = False
                 Find_Line_StageIntersection(IsBehindWall, HP.X, HP.Z, m2, DS.Staging(MyIndex).S(MyN), ANX.X, ANX.Y)
             End If
             Return ANX
