@@ -206,7 +206,7 @@ Partial Module MOD_PileSettlementAnalysis
                 End If
 
                 'determine if coring through rock is used, and if rock, see if smooth side is used.
-                Dim Cored As Boolean
+                Dim Cored As Boolean = False
                 ' Only install methods 1 and 3 through soil type 5 can be cored. Options 1 and 2
                 ' both set Cored. Option 0 leaves Cored unset here.
                 If HP.PileInstallMethod = 3 Or HP.PileInstallMethod = 1 Then
