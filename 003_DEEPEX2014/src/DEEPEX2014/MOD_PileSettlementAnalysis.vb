@@ -74,7 +74,7 @@ Partial Public Module MOD_PileSettlementAnalysis
                               , ByRef MyAxLoads As MOD_LoadGroup.LoadGroup, ByRef MyTrapLoads As MOD_TrapLoadGroup.TrapLoadGroup, ByVal OptionLimitSVEtoTopOfPile As Boolean, ByVal OptAnalyzeNHcapacityEnvelopes As Boolean, Optional ByVal Preduction As List(Of Double) = Nothing) As Integer
 
             If Me.OptpasFromFEM3DEEPEX = False Then
-                Return Me.Analyze_BASE(P3, MySoils, DS, SP, HA, RES, MyB, MyAxLoads, MyTrapLoads, OptionLimitSVEtoTopOfPile, OptAnalyzeNHcapacityEnvelopes)
+                Return Me.Analyze_BASE(P3, MySoils, DS, SP, HA, RES, MyB, MyAxLoads, MyTrapLoads, OptionLimitSVEtoTopOfPile, OptAnalyzeNHcapacityEnvelopes, Preduction)
             Else
                 Return Me.Analyze_FEM3D_DEEPEX(P3, MySoils, DS, SP, HA, RES, MyB, OptionLimitSVEtoTopOfPile, OptAnalyzeNHcapacityEnvelopes, Preduction)
             End If
@@ -436,10 +436,10 @@ Partial Public Module MOD_PileSettlementAnalysis
                 If RES.IsActive(perform) = True Then
                     Call FemtoPileresults(perform, RES.StressPoints(perform))
                     Dim AssumeZero As New MOD_HelicalPileAnalysisSettings.Helical_Analysis_Settings(DS.ProjectInfo)
-                    HA.CopyTo(HA, DS.ProjectInfo)
+                    HA.CopyTo(AssumeZero, DS.ProjectInfo)
                     AssumeZero.UseMobAxialForSTRcheckAxial = True
 
-                    Call Me.CalculateStructuralCapacityWithCodesStressPoints(perform, SP, DS, P3.HelicalAnchors, RES.StressPoints(perform), HA, RES, MyAxLoads, False, MPL, MPLwithConcrete, P3)
+                    Call Me.CalculateStructuralCapacityWithCodesStressPoints(perform, SP, DS, P3.HelicalAnchors, RES.StressPoints(perform), AssumeZero, RES, MyAxLoads, False, MPL, MPLwithConcrete, P3)
 
                 End If
             Else
