@@ -253,7 +253,7 @@ Public Module MOD_PileStrFactors
             MyPILESTR.LoadingType = PileSTR_FactorCase.LoadType_ALL
             MyPILESTR.MaterialType.Add(9)
             MyPILESTR.HasMaxFy = False
-            MyPILESTR.alpha_MAT = Math.Round(0.36)
+            MyPILESTR.alpha_MAT = Math.Round(0.36, 3)
             MyPILESTR.HasMinFy = False
             MyPILESTR.HasMaxFyALL = 0
             PILESTR.Add(MyPILESTR)
@@ -726,7 +726,7 @@ Public Module MOD_PileStrFactors
             MyPILESTR.LoadingType = PileSTR_FactorCase.LoadType_ALL
             MyPILESTR.MaterialType.Add(9)
             MyPILESTR.HasMaxFy = False
-            MyPILESTR.alpha_MAT = Math.Round(0.36)
+            MyPILESTR.alpha_MAT = Math.Round(0.36, 3)
             MyPILESTR.HasMinFy = False
             MyPILESTR.HasMaxFyALL = 0
             PILESTR.Add(MyPILESTR)
@@ -932,7 +932,7 @@ Public Module MOD_PileStrFactors
             MyPILESTR.LoadingType = PileSTR_FactorCase.LoadType_ALL
             MyPILESTR.MaterialType.Add(9)
             MyPILESTR.HasMaxFy = False
-            MyPILESTR.alpha_MAT = Math.Round(0.36)
+            MyPILESTR.alpha_MAT = Math.Round(0.36, 3)
             MyPILESTR.HasMinFy = False
             MyPILESTR.HasMaxFyALL = 0
             PILESTR.Add(MyPILESTR)
