@@ -389,6 +389,7 @@ Namespace DEEPEX2014
                         gammaT = MySoil.gt * ConvG
                         If gammaT > 0.0 Then Ks(i) = MySoil.rEur * MySoil.E / Math.Max(1.0, dZ * i)
                     Case 1
+                        gammaT = MySoil.gt * ConvG
                         U = Water_UatXYZ(MyN, GWT, MyW, ST, ST, X, Z, 0.0, MyU, DS.ProjectInfo, DS, Wres, P3)
                         If X <= MyW.X Then
                             YW = GWT.Z
@@ -798,7 +799,7 @@ Namespace DEEPEX2014
                 tfFr(i) = DFRmultUse * SNp(i) * Math.Tan(DFRP * MySoil.FR * Math.PI / 180.0)
                 Cadh(i) = aAdh * CmultUse * MySoil.c / ConvC
 
-                dQ = Math.PI * dL * ((tfFr(i - 1) + Cadh(i - 1)) * Perim(i - 1) + (tfFr(i) + Cadh(i)) * Perim(i)) / 2.0
+                dQ = dL * ((tfFr(i - 1) + Cadh(i - 1)) * Perim(i - 1) + (tfFr(i) + Cadh(i)) * Perim(i)) / 2.0
                 ' The per-segment cap is dL·Pskin·tfLim. For example, dL = 1, Pskin = 3 and tfLim
                 ' = 2 limit a segment to 6.
                 If LimitSkinB Then dQ = Math.Min(dQ, dL * Pskin * tfLim)
@@ -893,8 +894,8 @@ Namespace DEEPEX2014
             ReDim Ptension(nU)
 
             If DS.Staging(0).S(MyN).UseWallAxial Then
-                calc_total_pile_axial(DS, Pcomp, tempC, MyN, Windex, check_uplift, P3)
-                calc_total_pile_axial(DS, Ptension, tempC, MyN, Windex, check_uplift, P3)
+                calc_total_pile_axial(DS, Pcomp, tempC, MyN, Windex, False, P3)
+                calc_total_pile_axial(DS, Ptension, tempC, MyN, Windex, True, P3)
 
                 For i = 0 To DS.Staging(Windex).Wres.Nd()
                     DS.Staging(Windex).Wres.PdesignComp(i, MyN) = Pcomp(i)
@@ -958,6 +959,7 @@ Namespace DEEPEX2014
             For j = 0 To nU
                 If MySP(j).IsActive(MyN) Then
                     If Windex = MySP(j).WallIndex Or Windex = MySP(j).WallIndexEnd Then
+                        For i = 0 To MyW.Nd()
                         If MyW.RES.EL(i) <= MySP(j).Z Then
                             Select Case MySP(j).Type
                                 Case 0
@@ -1005,6 +1007,7 @@ Namespace DEEPEX2014
                                     End If
                             End Select
                         End If
+                        Next
                     End If
                 End If
             Next
@@ -1071,7 +1074,7 @@ Namespace DEEPEX2014
                                     ' The bracket halved is the mean of the intensity at Ztop and
                                     ' at the node. Nodes below the band receive the full lower
                                     ' intensity Q2·LF.
-                                    P(i) = P(i) + LF * (MyW.RES.EL(i + 1) - MyW.RES.EL(i)) * (2.0 * Q1 + Slope * (Ztop - MyW.RES.EL(i))) / 2.0
+                                    P(i) = P(i) + LF * (Ztop - MyW.RES.EL(i)) * (2.0 * Q1 + Slope * (MyW.RES.EL(i) - Ztop)) / 2.0
                                 ElseIf MyW.RES.EL(i) < Zbot Then
                                     P(i) = P(i) + Q2 * LF
                                 End If
@@ -1619,7 +1622,7 @@ Namespace DEEPEX2014
                 If TB.UseAdhesionFactors Then
                     If c <= TB.Clim1 Then AdhesionFactor = TB.aC1
                     If c > TB.Clim1 And c < TB.Clim2 Then AdhesionFactor = TB.aC1 + (c - TB.Clim1) * (TB.aC2 - TB.aC1) / (TB.Clim2 - TB.Clim1)
-                    If c > TB.Clim2 Then AdhesionFactor = TB.aC2
+                    If c >= TB.Clim2 Then AdhesionFactor = TB.aC2
                 Else
                     AdhesionFactor = 1.0
                 End If
@@ -2083,7 +2086,7 @@ PlaceBearing:
 
                         If Math.Round(EL, 5) < Math.Round(DS.Staging(Windex).MyWall.Top, 5) And Math.Round(EL, 5) >= Math.Round(DS.Staging(Windex).MyWall.Top - DS.Staging(Windex).MyWall.L, 5) Then
                             'this is the location of the stage top
-                            MyValI = DS.MyWallIndex(MyN)
+                            MyValI = DS.MyWallIndex(Windex)
                             GoTo DoneI
                         End If
                     End If
@@ -2109,7 +2112,7 @@ DoneI:
 
                         If Math.Round(EL, 5) <= Math.Round(DS.Staging(Windex).MyWall.Top, 5) And Math.Round(EL, 5) > Math.Round(DS.Staging(Windex).MyWall.Top - DS.Staging(Windex).MyWall.L, 5) Then
                             'this is the location of the stage top
-                            MyValJ = DS.MyWallIndex(MyN)
+                            MyValJ = DS.MyWallIndex(Windex)
                             GoTo DoneJ
                         End If
                     End If
@@ -2380,7 +2383,7 @@ DoneJ:
 
                         If MyWsec.UseReinforcement = False Then
                             DFRP = MyPS.DFRPsteel / 100.0
-                            If Math.Round(MyWsec.Beam.D, 3) < Math.Round(MyWsec.W, 3) Then UseBonds = True
+                            If Math.Round(MyWsec.Beam.D, 3) < Math.Round(MyWsec.W, 3) Then UseBondB = True
                         Else
                             DFRP = MyPS.DFRPconc / 100.0
                         End If
@@ -2389,7 +2392,7 @@ DoneJ:
                     Case 1, 8, 9
 
                         DFRP = MyPS.DFRPsteel / 100.0
-                        UseBonds = False 'make false for double sheetpile wall
+                        UseBondB = False 'make false for double sheetpile wall
                     Case 2, 3
 
                         DFRP = MyPS.DFRPconc / 100.0
@@ -2860,7 +2863,7 @@ Check_Steel_Beam_done:
             Public Sub WallAxial_CalculateBearing(ByRef MyN As Integer, ByRef MyW As WallResults, ByVal MyB As Boring, ByRef DS As DesignSection, ByRef Windex As Integer, ByRef MySoils As List(Of Soil), ByRef tempUserCode As General_SoilCode, ByRef MyPS As PileSetting, ByRef Wsec As Wall, ByRef MyScratch As ScratchWriter, ByRef P3 As Project3D_Deep)
 
                 Try
-                    If MyPS.IncludeEndBearing Then
+                    If Not MyPS.IncludeEndBearing Then
                         MyW.PaxialBearingCap(MyN) = 0.0
                         MyW.PaxialBearingCap_DES(MyN) = 0.0
                     Else
@@ -3170,8 +3173,8 @@ Check_Steel_Beam_done:
                     c100 *= UnitConvert(1).S / UnitConvert(MyU - 1).S
                 End If
                 If c <= c0 Then API_Approach_2 = 1.0
-                If c > c0 And c < c100 Then API_Approach_2 = 1.0 + (c - c0) * (0.5) / (c100 - c0)
-                If c > c100 Then API_Approach_2 = 0.5
+                If c > c0 And c < c100 Then API_Approach_2 = 1.0 - (c - c0) * (0.5) / (c100 - c0)
+                If c >= c100 Then API_Approach_2 = 0.5
             End Function
 
         End Class
