@@ -43,7 +43,7 @@ Public Module MOD_Pref
 
         ''' <summary>
         ''' The values written are this instance's fields. S only stops the write when it is
-        ''' Nothing. Any error ends the sub silently.
+        ''' Nothing. Any error is passed on to the caller.
         ''' </summary>
         Public Sub WriteXMLfile(ByRef S As Prefs, ByVal basePath As String)
             On Error GoTo L0
@@ -59,7 +59,9 @@ Public Module MOD_Pref
             WriteToXML(writer, "Preferences")
             writer.WriteEndDocument()
             writer.Close()
+            Exit Sub
 L0:
+            Throw Err.GetException()
         End Sub
         Public Sub ReadXMLfile(ByVal BasePath As String)
             On Error GoTo L0
