@@ -400,14 +400,13 @@ Public Module MOD_ProjectAreas
             If Not IsOpen Then G1.CloseFigure()
             GenerateDetectionPaths(DetectPath, G1, MyPen)
             g.DrawPath(MyPen, G1)
+            G1.Dispose()
 
         End Sub
 
         Public Sub DrawOnPlanLatitude(ByRef gmp As GMap.NET.WindowsForms.GMapControl, ByRef MyPen As System.Drawing.Pen, ByRef g As System.Drawing.Graphics, Optional ByRef FillBrush As System.Drawing.Brush = Nothing)
-            ' Exits only when both PT and PT_GLOBAL have at most one point.
-            If PT.Count <= 1 Then
-                If PT_GLOBAL.Count <= 1 Then Exit Sub
-            End If
+            ' Exits when PT_GLOBAL has at most one point.
+            If PT_GLOBAL.Count <= 1 Then Exit Sub
             Dim G1 As New System.Drawing.Drawing2D.GraphicsPath
             Dim i As Integer
             Dim Points() As System.Drawing.PointF
@@ -427,6 +426,7 @@ Public Module MOD_ProjectAreas
             ' The fill comes before the outline so the outline stays on top.
             If FillBrush IsNot Nothing Then g.FillPath(FillBrush, G1)
             g.DrawPath(MyPen, G1)
+            G1.Dispose()
 
         End Sub
 
@@ -452,6 +452,7 @@ Public Module MOD_ProjectAreas
                 DP.Handle.X = PT.Item(0).x
                 DP.Handle.Y = PT.Item(0).y
             End If
+            If DP.GRP IsNot Nothing Then DP.GRP.Dispose()
             DP.GRP = New System.Drawing.Drawing2D.GraphicsPath
             DP.GRP.AddPath(GRP, False)
 
@@ -459,6 +460,7 @@ Public Module MOD_ProjectAreas
             ' testing. The path is rebuilt on every draw, so detection follows the last drawn
             ' position.
             DP.GRP.Widen(p)
+            p.Dispose()
 
         End Sub
 
