@@ -50,15 +50,16 @@ Partial Module MOD_ProjectManagement
                 FILE_STRING = FILE_STRING & myString & vbCrLf
                 LC = LC + 1
             End While
+            FileClose(fileNum)
             ' This runs on the whole text before any field is parsed with CDbl or CInt.
             Smart_DecimalStringReplace(FILE_STRING, ".")
 
             LEN_movedHoles = FILE_STRING.Length
         Catch excep As System.Exception
-
+            FileClose(fileNum)
+            Throw
         End Try
-        ' If the file could not be read, FILE_STRING is empty, IndexOf returns -1 and the
-        ' Substring below throws out of this sub.
+        ' If the file could not be read, the error leaves this sub before any parsing.
         With FILE_STRING
             ' The header holds currency DES, CONV and the crew count, then four skipped fields and
             ' a last field ending at vbCrLf. Each step moves first past the field and its tab.
@@ -93,9 +94,9 @@ Partial Module MOD_ProjectManagement
             ' Adding 2 skips the CR and LF, leaving first at the start of the first crew line.
             first = first + seperator.Length + 2
 
-            ' LC - 2 rows are read here, one fewer than the lines after the header.
+            ' LC - 1 rows are read here, one per line after the header.
             ' Open_Default_Crew reads LC - 1.
-            For J = 1 To LC - 2
+            For J = 1 To LC - 1
 
                 Crew_From_String(FILE_STRING, first, CRW, vbTab)
                 ' Only MyI = 2 converts on load, using the currency of P3.DEEP_COST(0) and the
@@ -201,11 +202,13 @@ Partial Module MOD_ProjectManagement
                 LC = LC + 1
 
             End While
+            FileClose(fileNum)
             Smart_DecimalStringReplace(FILE_STRING, ".")
 
             LEN_movedHoles = FILE_STRING.Length
         Catch excep As System.Exception
-
+            FileClose(fileNum)
+            Throw
         End Try
         With FILE_STRING
             first = 0
