@@ -615,7 +615,7 @@ EXITNOW:
         End If
 
 
-        Dim j As Integer
+        Dim j, k As Integer
         Dim Ncrews As Integer
         Dim NDEN As Integer
 
@@ -634,14 +634,16 @@ EXITNOW:
                 End If
 
             Case 1 'CONCRETE
-                NDEN = NDEN
+                NDEN = Ncrews
 
                 If T.Crews(2).IsActive(MyN) Then
 
 
                     For j = 0 To 2
                         If T.Crews(2).SubCrews(j).IsActive(MyN) Then
-                            NDEN = NDEN + T.Crews(2).SubCrews(j).Ncrews(j)
+                            For k = 0 To T.Crews(2).SubCrews(j).Ncrews.GetUpperBound(0)
+                                NDEN = NDEN + T.Crews(2).SubCrews(j).Ncrews(k)
+                            Next
                         End If
                     Next
 
@@ -649,13 +651,15 @@ EXITNOW:
 
             Case 2
 
-                NDEN = NDEN
+                NDEN = Ncrews
 
 
                 If T.Crews(1).IsActive(MyN) Then
                     For j = 0 To 1
                         If T.Crews(1).SubCrews(j).IsActive(MyN) Then
-                            NDEN = NDEN + T.Crews(2).SubCrews(j).Ncrews(j)
+                            For k = 0 To T.Crews(1).SubCrews(j).Ncrews.GetUpperBound(0)
+                                NDEN = NDEN + T.Crews(1).SubCrews(j).Ncrews(k)
+                            Next
                         End If
                     Next
 
