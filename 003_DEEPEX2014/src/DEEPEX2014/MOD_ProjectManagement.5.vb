@@ -637,7 +637,7 @@ Partial Module MOD_ProjectManagement
                 ' The rock pass starts the day after the soil pass finishes.
                 TI = DateAdd(DateInterval.Day, 1.00#, TF)
                 TF = TI
-                Schedule_Task(C, Crew2Sche, Qwall, Qwall_Q, CewS, Qwall_DA, Qwall_DC, GEst, TI, TF, GRAW_1)
+                Schedule_Task(C, Qwall_Rock, Qwall, Qwall_Q, CewS, Qwall_DA, Qwall_DC, GEst, TI, TF, GRAW_1)
             End If
 
             ' Both raw installation costs are scaled by the installation factor from Get_Minst
