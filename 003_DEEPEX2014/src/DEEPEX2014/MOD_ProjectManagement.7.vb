@@ -35,6 +35,7 @@ Partial Module MOD_ProjectManagement
             w.WriteAttributeString("ID", ID)
             Dim iCount As Integer = -1
             For Each iExp As Expense In EXP
+                iCount += 1
                 iExp.WriteToXML(w, iCount)
             Next
             w.WriteEndElement()
