@@ -78,10 +78,10 @@ Module MOD_ProjectPlanImages
             Dim RefPpxX As Double = MyImg.Width / 2.0 - RefPX
             Dim RefPpxY As Double = MyImg.Height / 2.0 - RefPY
 
-            ' World point of the image center: width 200, RefPX 40 gives 60 px; at Scale 0.5 and
-            ' RefX 100 that is 130.
-            Dim LocWX As Double = RefPpxX * Scale + RefX
-            Dim LocWY As Double = RefY - RefPpxY * Scale
+            ' World point of the image center, its offset turned by Rotation: unrotated, width 200,
+            ' RefPX 40 gives 60 px; at Scale 0.5 and RefX 100 that is 130.
+            Dim LocWX As Double = (RefPpxX * Math.Cos(Beta) + RefPpxY * Math.Sin(Beta)) * Scale + RefX
+            Dim LocWY As Double = RefY + (RefPpxX * Math.Sin(Beta) - RefPpxY * Math.Cos(Beta)) * Scale
             ' Screen point of the top-left corner, so the scaled image is centered on that world
             ' point. Screen Y is flipped through Ymax.
             px = CInt(Xo + (LocWX - MyG.Xmin) * MyG.ScaleX - ScX * MyImg.Width / 2)
@@ -97,6 +97,8 @@ Module MOD_ProjectPlanImages
             gr.Transform = Mat
             gr.DrawImage(MyImg, 0, 0)
             gr.Transform = gt
+            Mat.Dispose()
+            gt.Dispose()
         End Sub
         Public Shared Sub DrawImages(ByRef PL As List(Of ProjectPlanImage), ByRef gr As Graphics, ByRef MyG As GraphSetting, ByRef AlphaLevel As Double, ByRef Xo As Integer, ByRef Yo As Integer)
             For Each MyImg As ProjectPlanImage In PL
