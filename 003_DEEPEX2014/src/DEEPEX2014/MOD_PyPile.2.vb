@@ -73,7 +73,7 @@ Partial Module MOD_PyPile
                 With PileSections(PileSections.Count - 1)
                     ' Count-2 and Count-1 are both concPopovic with the same inputs. They are
                     ' passed in the opposite order from the pipe and square branches.
-                    .inputSteelIbeam(materials(materials.Count - 3).id, materials(materials.Count - 2).id, materials(materials.Count - 1).id, s.bf * ConvDtoCm, s.tf * ConvDtoCm, s.D * ConvDtoCm, s.tw * ConvDtoCm, s.E * ConvE, s.J, Cover * ConvDtoCm, P3.Concrete(concreteid).E * ConvE)
+                    .inputSteelIbeam(materials(materials.Count - 3).id, materials(materials.Count - 2).id, materials(materials.Count - 1).id, s.bf * ConvDtoCm, s.tf * ConvDtoCm, s.D * ConvDtoCm, s.tw * ConvDtoCm, s.E * ConvE, s.J * ConvJtoCm4, Cover * ConvDtoCm, P3.Concrete(concreteid).E * ConvE)
                 End With
 
             End If
