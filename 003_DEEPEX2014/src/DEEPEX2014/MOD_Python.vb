@@ -15,6 +15,7 @@ Public Class MOD_Python
         ' block the script while this side waits for it to exit.
         Dim outstr As String = proc.StandardOutput.ReadToEnd
         proc.WaitForExit()
+        proc.Dispose()
 
         Return outstr ' Return only the output from the Python script
     End Function
@@ -27,7 +28,7 @@ Public Class MOD_Python
         proc_start_info.FileName = pythonExe
         ' Script path and JSON are each wrapped in double quotes so spaces inside them stay within
         ' one argument.
-        proc_start_info.Arguments = """" & pythonScript & """" & " " & """" & json & """"
+        proc_start_info.Arguments = """" & pythonScript & """" & " " & QuoteArgument(json)
         proc_start_info.RedirectStandardOutput = True
         proc_start_info.UseShellExecute = False
         proc_start_info.CreateNoWindow = RunNotVisible
@@ -35,6 +36,7 @@ Public Class MOD_Python
 
         Dim outstr As String = proc.StandardOutput.ReadToEnd
         proc.WaitForExit()
+        proc.Dispose()
 
         Return outstr
     End Function
@@ -105,8 +107,9 @@ Public Class MOD_Python
             Dim proc As Process = Process.Start(proc_start_info)
 
             proc.WaitForExit()
+            If proc.ExitCode <> 0 Then Throw New InvalidOperationException("pip install exited with code " & proc.ExitCode & ".")
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
     Public Sub GetVersionModule(ByVal pythonExe As String, ByVal moduleinstallation As String, Optional ByVal RunNotVisible As Boolean = True)
@@ -143,9 +146,9 @@ Public Class MOD_Python
             Else
                 Dim Exists = False
                 For Each readitem In readText
-                    ' Matching is by substring, so any config line containing the module name,
-                    ' including the header lines, counts as installed.
-                    If readitem.Contains(item) Then Exists = True
+                    ' Matching is by whole line, so only a config line equal to the module name
+                    ' counts as installed.
+                    If readitem = item Then Exists = True
                 Next
                 If Exists = True Then
                 Else
@@ -154,19 +157,28 @@ Public Class MOD_Python
                     LoadingScreen.Hide()
                     Dim result As DialogResult = MessageBox.Show("To proceed with this operation, the required Python module '" & item & "' must be installed on your system." & vbCrLf & "Would you like to install '" & item & "' now?", "Python Engine Requirements Not Met", MessageBoxButtons.YesNo)
                     If result = DialogResult.No Then
+                        Success = False
                     ElseIf result = DialogResult.Yes Then
-                        InstallModule(pythonExe, item, RunNotVisible)
+                        Dim Installed = True
+                        Try
+                            InstallModule(pythonExe, item, RunNotVisible)
+                        Catch ex As Exception
+                            Installed = False
+                            Success = False
+                        End Try
                         LoadingScreen.Show()
-                        ' The module is recorded once pip exits, so the user is not asked about it
+                        ' The module is recorded once pip succeeds, so the user is not asked about it
                         ' again.
-                        Using writer As IO.StreamWriter = IO.File.AppendText(configurationPath)
-                            writer.WriteLine(item)
-                        End Using
+                        If Installed Then
+                            Using writer As IO.StreamWriter = IO.File.AppendText(configurationPath)
+                                writer.WriteLine(item)
+                            End Using
+                        End If
                     End If
                 End If
             End If
         Next
-        ' Always True, so this result does not show whether modules were installed or declined.
+        ' False when a module was declined or could not be installed.
         Return Success
     End Function
     ''' <summary>
@@ -185,5 +197,10 @@ Public Class MOD_Python
             Text = Text & "\" & Chr(34) & readtext1(i)
         Next
     End Sub
+    Private Shared Function QuoteArgument(ByVal arg As String) As String
+        Dim escaped = System.Text.RegularExpressions.Regex.Replace(arg, "(\\*)""", "$1$1\""")
+        escaped = System.Text.RegularExpressions.Regex.Replace(escaped, "(\\+)$", "$1$1")
+        Return """" & escaped & """"
+    End Function
 End Class
 End Namespace
