@@ -197,8 +197,8 @@ Public Module MOD_QuayWallOptions
         End Sub
 
         Public Sub ModifyUnits(ByRef U As UnitConversion, ByRef DoRound As Boolean)
-            ' Only lengths are scaled. MATindex, FillType and FillDepthUser are left as they are.
-            StartFromBottom *= U.L : EndToFromTop *= U.L
+            ' Only lengths are scaled. MATindex and FillType are left as they are.
+            StartFromBottom *= U.L : EndToFromTop *= U.L : FillDepthUser *= U.L
             For Each Pt In pts
                 Pt.X *= U.L : Pt.Y *= U.L
             Next
@@ -206,6 +206,7 @@ Public Module MOD_QuayWallOptions
                 ' Rounding happens after scaling, to U.rL decimals.
                 StartFromBottom = Math.Round(StartFromBottom, U.rL)
                 EndToFromTop = Math.Round(EndToFromTop, U.rL)
+                FillDepthUser = Math.Round(FillDepthUser, U.rL)
                 For Each PT In pts
                     PT.X = Math.Round(PT.X, U.rL)
                     PT.Y = Math.Round(PT.Y, U.rL)
