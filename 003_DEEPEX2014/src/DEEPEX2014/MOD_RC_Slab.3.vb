@@ -513,7 +513,7 @@ Partial Module MOD_RC_Slab
 
                     Call Define_Slab_reinforcement_table_length(n1, nFull, nFull_prev)
 
-                    For i = 0 To n1
+                    For i = nFull_prev + 1 To nFull
                         Slab_Reinf(i) = New Slab_Reinforcement
                         Slab_Reinf(i).Is_X_direction = True
                         Slab_Reinf(i).Is_Extra = False
