@@ -187,10 +187,10 @@ Partial Module MOD_RC_Slab
                             Slab_Reinf(i).Points(2).Y = Slab_Reinf(i).L1 + Slab_Reinf(i).L2
                             Slab_Reinf(i).Points(3).Y = Slab_Reinf(i).L1 + Slab_Reinf(i).L2 + Slab_Reinf(i).L3
 
-                            Slab_Reinf(i).Points(0).Z = (Sections(0).Dx) * MyI.ConvDX
-                            Slab_Reinf(i).Points(1).Z = (Sections(0).Dx) * MyI.ConvDX
-                            Slab_Reinf(i).Points(2).Z = (Sections(0).h - Sections(0).Dx) * MyI.ConvDX
-                            Slab_Reinf(i).Points(3).Z = (Sections(0).h - Sections(0).Dx) * MyI.ConvDX
+                            Slab_Reinf(i).Points(0).Z = (Sections(0).Dy) * MyI.ConvDX
+                            Slab_Reinf(i).Points(1).Z = (Sections(0).Dy) * MyI.ConvDX
+                            Slab_Reinf(i).Points(2).Z = (Sections(0).h - Sections(0).Dy) * MyI.ConvDX
+                            Slab_Reinf(i).Points(3).Z = (Sections(0).h - Sections(0).Dy) * MyI.ConvDX
 
                             ' Unlike the alternating main bars, extras are evenly spaced, one
                             ' dStep from the bar before.
@@ -600,10 +600,10 @@ Partial Module MOD_RC_Slab
                             Slab_Reinf(i).Points(2).Y = Slab_Reinf(i).L1 + Slab_Reinf(i).L2
                             Slab_Reinf(i).Points(3).Y = Slab_Reinf(i).L1 + Slab_Reinf(i).L2 + Slab_Reinf(i).L3
 
-                            Slab_Reinf(i).Points(0).Z = (Sections(0).Dx) * MyI.ConvDX
-                            Slab_Reinf(i).Points(1).Z = (Sections(0).Dx) * MyI.ConvDX
-                            Slab_Reinf(i).Points(2).Z = (Sections(0).h - Sections(0).Dx) * MyI.ConvDX
-                            Slab_Reinf(i).Points(3).Z = (Sections(0).h - Sections(0).Dx) * MyI.ConvDX
+                            Slab_Reinf(i).Points(0).Z = (Sections(0).Dy) * MyI.ConvDX
+                            Slab_Reinf(i).Points(1).Z = (Sections(0).Dy) * MyI.ConvDX
+                            Slab_Reinf(i).Points(2).Z = (Sections(0).h - Sections(0).Dy) * MyI.ConvDX
+                            Slab_Reinf(i).Points(3).Z = (Sections(0).h - Sections(0).Dy) * MyI.ConvDX
 
                             If i = nFull_prev + 1 Then
                                 Slab_Reinf(i).Points(0).X = S_edgeX + g

@@ -556,7 +556,7 @@ Partial Module MOD_RC_Slab
                         Slab_Reinf(i).Points(0).Y = 0
                         Slab_Reinf(i).Points(1).Y = Slab_Reinf(i).L1 + Slab_Reinf(i).L2 + Slab_Reinf(i).L3
 
-                        Slab_Reinf(i).Points(0).Z = Sections(0).Dx * MyI.ConvDX
+                        Slab_Reinf(i).Points(0).Z = Sections(0).Dy * MyI.ConvDX
                         Slab_Reinf(i).Points(1).Z = Slab_Reinf(i).Points(0).Z
 
                         If i = nFull_prev + 1 Then
