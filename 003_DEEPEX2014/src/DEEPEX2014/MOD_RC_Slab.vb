@@ -234,6 +234,8 @@ Partial Public Module MOD_RC_Slab
                 ' Clamps to the last material when fewer than three exist. For example, an upper
                 ' bound of 1 gives 1.
                 SL(i).RebarMatIndex = Math.Min(2, Project3D.RebarSteel.GetUpperBound(0))
+                SL(i).Fy = Project3D.RebarSteel(SL(i).RebarMatIndex).FT(0)
+                SL(i).Fyd = Project3D.RebarSteel(SL(i).RebarMatIndex).FT(0)
             Next i
 
         End Sub
@@ -361,6 +363,7 @@ Partial Public Module MOD_RC_Slab
         ' GetUpperBound throws when S1.S_x or S1.S_y is Nothing. The handler then gives S1
         ' one-element arrays so index 0 can be read below.
         Try
+            nx_add_up = S1.S_add.GetUpperBound(0)
             nXFD_UP = S1.S_x.GetUpperBound(0)
             nyFD_UP = S1.S_y.GetUpperBound(0)
         Catch ex As Exception
@@ -378,6 +381,9 @@ Partial Public Module MOD_RC_Slab
         S2.h = S1.h
         S2.d = S1.d
         S2.C = S1.C
+        S2.Beff = S1.Beff
+        S2.Dx = S1.Dx
+        S2.Dy = S1.Dy
         S2.Direction = S1.Direction
         S2.Edge_Is_Fixed = S1.Edge_Is_Fixed
         S2.Type = S1.Type
@@ -526,7 +532,7 @@ Partial Public Module MOD_RC_Slab
             S2.Sections(i) = New Slab_Section
             Copy_Slab_Sections(S1.Sections(i), S2.Sections(i))
         Next
-        Copy_Slab_Reinforcements(S2.Slab_Reinf, S1.Slab_Reinf)
+        Copy_Slab_Reinforcements(S1.Slab_Reinf, S2.Slab_Reinf)
 
         S2.IsCalculated = S1.IsCalculated
 
@@ -602,7 +608,7 @@ Partial Public Module MOD_RC_Slab
         ReDim SR2.Points(n)
         For i = 0 To n
             SR2.Points(i) = New Node3D
-            SR2.Points(i) = SR1.Points(i)
+            Copy_Node3DC(SR1.Points(i), SR2.Points(i))
         Next
         SR2.Is_Inclined = SR1.Is_Inclined
         SR2.Dist = SR1.Dist
@@ -616,7 +622,7 @@ Partial Public Module MOD_RC_Slab
 
     End Sub
 
-    Sub Copy_Slab_Reinforcements(ByRef SR1() As Slab_Reinforcement, SR2() As Slab_Reinforcement)
+    Sub Copy_Slab_Reinforcements(ByRef SR1() As Slab_Reinforcement, ByRef SR2() As Slab_Reinforcement)
         Dim i As Integer, n As Integer
         n = SR1.GetUpperBound(0)
         ReDim SR2(n)
