@@ -126,8 +126,9 @@ Partial Module MOD_RCsolver_Calculations
             MyXML.MyRow.Add(CStr(Temp2))
             Return temp
         End Function
-        Function Return_Extra_reinf_String(ByRef S As Double, ByRef R As Rebar, ByRef TempS As String, ByRef MyXML As MyXML_Result) As String
-            Dim temp As String = "Extra Reinforcement: " + R.Name + "/" + CStr(S * 10)
+        Function Return_Extra_reinf_String(ByRef S As Double, ByRef R As Rebar, ByRef TempS As String, ByRef MyXML As MyXML_Result, ByRef MyI As ProjectInformation) As String
+            Dim ConvRebarD As Double = MyI.ConvDX / MyI.ConvDC
+            Dim temp As String = "Extra Reinforcement: " + R.Name + "/" + CStr(S * ConvRebarD)
             TempS = TempS + temp + vbNewLine
             ' The blank line separates this edge's log from the next edge.
             TempS = TempS + vbNewLine
@@ -135,7 +136,7 @@ Partial Module MOD_RCsolver_Calculations
 
             Dim Temp2 As Object = "<row><c><x v='" & lstr(6322) & "'/></c>"
 
-            Temp2 += "<f v='0'><n><x v='" & R.Name & "'/></n><d><x v='" & S * 10 & "'/></d></f></row>"
+            Temp2 += "<f v='0'><n><x v='" & R.Name & "'/></n><d><x v='" & S * ConvRebarD & "'/></d></f></row>"
             MyXML.MyRow.Add(CStr(Temp2))
             MyXML.MyRow.Add("<row><c><x v=' '/></c></row>")
             Return temp
@@ -184,7 +185,7 @@ Partial Module MOD_RCsolver_Calculations
                         ' The extra bars reuse the edge spacing, so adding them restores the field
                         ' bar density along that edge.
                         MyCE.Sections(2).S_add(0) = MyCE.Sections(2).S_x(0)
-                        temp = Return_Extra_reinf_String(MyCE.Sections(2).S_add(0), MyCE.Sections(2).Rx(0), TempS, MyXML)
+                        temp = Return_Extra_reinf_String(MyCE.Sections(2).S_add(0), MyCE.Sections(2).Rx(0), TempS, MyXML, MyI)
                         TempS = TempS + vbNewLine
                     End If
                     TempS = TempS + "Top Edge Calculations" + vbNewLine
@@ -209,7 +210,7 @@ Partial Module MOD_RCsolver_Calculations
                         MyXML.MyRow.Add("<row><c><x v=' '/></c></row>")
                     Else
                         MyCE.Sections(1).S_add(0) = MyCE.Sections(1).S_x(0)
-                        temp = Return_Extra_reinf_String(MyCE.Sections(1).S_add(0), MyCE.Sections(1).Rx(0), TempS, MyXML)
+                        temp = Return_Extra_reinf_String(MyCE.Sections(1).S_add(0), MyCE.Sections(1).Rx(0), TempS, MyXML, MyI)
                         TempS = TempS + vbNewLine
                     End If
                     Return
@@ -241,7 +242,7 @@ Partial Module MOD_RCsolver_Calculations
                 MyXML.MyRow.Add("<row><c><x v=' '/></c></row>")
             Else
                 MyCE.Sections(3).S_add(0) = MyCE.Sections(3).S_y(0)
-                temp = Return_Extra_reinf_String(MyCE.Sections(3).S_add(0), MyCE.Sections(3).Ry(0), TempS, MyXML)
+                temp = Return_Extra_reinf_String(MyCE.Sections(3).S_add(0), MyCE.Sections(3).Ry(0), TempS, MyXML, MyI)
                 TempS = TempS + vbNewLine
             End If
 
@@ -265,7 +266,7 @@ Partial Module MOD_RCsolver_Calculations
                 MyXML.MyRow.Add("<row><c><x v=' '/></c></row>")
             Else
                 MyCE.Sections(4).S_add(0) = MyCE.Sections(4).S_y(0)
-                temp = Return_Extra_reinf_String(MyCE.Sections(4).S_add(0), MyCE.Sections(4).Ry(0), TempS, MyXML)
+                temp = Return_Extra_reinf_String(MyCE.Sections(4).S_add(0), MyCE.Sections(4).Ry(0), TempS, MyXML, MyI)
                 TempS = TempS + vbNewLine
             End If
 
