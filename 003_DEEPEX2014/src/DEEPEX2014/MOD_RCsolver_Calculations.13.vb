@@ -412,6 +412,7 @@ Partial Module MOD_RCsolver_Calculations
 
             Dim Design_Shear As Double
 
+            beam_angle = Mod_Math.FindAnglefromX(MyBeam.P1.X, MyBeam.P1.Y, MyBeam.P0.X, MyBeam.P0.Y)
             L_clean = Return_L_clean_for_beam_EC8(MyBeam, MyCols, beam_angle, size_of_beam, MyGeneralInfo)
             KV = MOD_ConcreteElements.Elements_Columns.GetUpperBound(0)
             Calc_MRDtop_MRDbot_for_each_beam(MyBeam, MyBeam.Node_index1, MRDtop_i, MRDbot_i, OptUseFrameRes)
@@ -425,7 +426,8 @@ Partial Module MOD_RCsolver_Calculations
                 Exit Sub
             End If
             Dim i_1 As Integer = Joints(MyBeam.Node_index1).Column_indexes.GetUpperBound(0)
-            Dim i_2 As Integer = Joints(MyBeam.Node_index2).Column_indexes.GetUpperBound(0)
+            Dim i_2 As Integer = -1
+            If Joints(MyBeam.Node_index2).Column_indexes IsNot Nothing Then i_2 = Joints(MyBeam.Node_index2).Column_indexes.GetUpperBound(0)
 
             ' The capacity variables are not reset between columns. A column whose Node_index1 is
             ' the joint fills the *_top slots, and one whose Node_index2 is the joint fills the
@@ -459,16 +461,17 @@ Partial Module MOD_RCsolver_Calculations
 
                     ' The first output pair feeds MRD_col_start_bot and the second pair feeds
                     ' MRD_col_start_top. The first pair is chosen when the column rotation equals
-                    ' the beam angle. This runs on every pass, so the last column checked sets the
-                    ' value.
+                    ' the beam angle. Only a column listed at the joint sets the choice.
                     MRD_col_start_bot = Math.Abs(MRC_col_start_bot) + Math.Abs(MRC_col_start_top)
                     MRD_col_start_top = Math.Abs(MRcbot_Start) + Math.Abs(MRCtop_Start)
 
 
-                    If Math.Round(Elements_Columns(i).Rotation, 4) = Math.Round(beam_angle, 4) Then
-                        MRD_conbined_for_design_shear_from_start_extern = MRD_col_start_bot
-                    Else
-                        MRD_conbined_for_design_shear_from_start_extern = MRD_col_start_top
+                    If Joints(MyBeam.Node_index1).Column_indexes(j).index = Elements_Columns(i).Member_Index Then
+                        If Math.Round(Elements_Columns(i).Rotation, 4) = Math.Round(beam_angle, 4) Then
+                            MRD_conbined_for_design_shear_from_start_extern = MRD_col_start_bot
+                        Else
+                            MRD_conbined_for_design_shear_from_start_extern = MRD_col_start_top
+                        End If
                     End If
                 Next j
 
@@ -495,10 +498,12 @@ Partial Module MOD_RCsolver_Calculations
                     MRD_col_end_top = Math.Abs(MRCbot_End) + Math.Abs(MRCtop_end)
 
 
-                    If Math.Round(Elements_Columns(i).Rotation, 4) = Math.Round(beam_angle, 4) Then
-                        MRD_conbined_for_design_shear_from_end_extern = MRD_col_end_bot
-                    Else
-                        MRD_conbined_for_design_shear_from_end_extern = MRD_col_end_top
+                    If Joints(MyBeam.Node_index2).Column_indexes(j).index = Elements_Columns(i).Member_Index Then
+                        If Math.Round(Elements_Columns(i).Rotation, 4) = Math.Round(beam_angle, 4) Then
+                            MRD_conbined_for_design_shear_from_end_extern = MRD_col_end_bot
+                        Else
+                            MRD_conbined_for_design_shear_from_end_extern = MRD_col_end_top
+                        End If
                     End If
 
 
@@ -621,7 +626,7 @@ Partial Module MOD_RCsolver_Calculations
                     If MyCols(icol).Sections(0).Type = SectionType.Circular Then
                         D_start = MyCols(icol).Sections(0).H
                     Else
-                        If Math.Round(MyCols(icol).Rotation, 4) = beam_angle Then
+                        If Math.Round(MyCols(icol).Rotation, 4) = Math.Round(beam_angle, 4) Then
                             D_start = MyCols(icol).Sections(0).Tw
                         Else
                             D_start = MyCols(icol).Sections(0).H
@@ -635,7 +640,7 @@ Partial Module MOD_RCsolver_Calculations
                     If MyCols(icol).Sections(0).Type = SectionType.Circular Then
                         D_end = MyCols(icol).Sections(0).H
                     Else
-                        If Math.Round(MyCols(icol).Rotation, 4) = beam_angle Then
+                        If Math.Round(MyCols(icol).Rotation, 4) = Math.Round(beam_angle, 4) Then
                             D_end = MyCols(icol).Sections(0).Tw
                         Else
                             D_end = MyCols(icol).Sections(0).H
