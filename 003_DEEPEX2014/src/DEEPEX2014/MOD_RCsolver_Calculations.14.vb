@@ -86,7 +86,7 @@ Partial Module MOD_RCsolver_Calculations
                 ' With no critical zones, both first-bar offsets come off Ltemp_rest and the rest
                 ' is split into Nrest-1 equal gaps. That gives Nrest stirrups, the last one
                 ' L_first_bar_End short of the far end.
-                Nrest = Int((Ltemp_rest - MyBeam.L_first_bar_End - MyBeam.L_first_bar_Start) / S_rest) + 1  ' numer of stirrups (plus one to count for the first one)
+                Nrest = Int((Ltemp_rest - MyBeam.L_first_bar_End - MyBeam.L_first_bar_Start) / S_rest) + 2  ' numer of stirrups (plus two so the Nrest-1 gaps never exceed S_rest)
                 Lmid = (Ltemp_rest - MyBeam.L_first_bar_End - MyBeam.L_first_bar_Start) / (Nrest - 1)  ' calculated spacing at the start
                 Ntotal = Nstart + Nrest + Nend - 1 ' total number of stirrups ( minus to exclude the first stirrup of the rest part)
 
@@ -117,12 +117,14 @@ Partial Module MOD_RCsolver_Calculations
             Dim Ntotal As Integer
             Dim i As Integer
 
-            ' Left and right critical lengths are handled separately. A length that is not
-            ' positive leaves its count and spacing at the default of zero.
+            ' Left and right critical lengths are handled separately. A right length that is not
+            ' positive leaves its count and spacing at zero; a left one counts only the first stirrup.
             If Ltemp_critL > 0 Then
                 S_start = MyBeam.Sections(0).Sv_crit * MyGeneralInfo.ConvDX  ' Potential strring spacing (converted to m)
                 Nstart = Int((Ltemp_critL - MyBeam.L_first_bar_Start) / S_start) + 2  ' number of stirrups start (plus one to count for the first one)
                 Lstart = (Ltemp_critL - MyBeam.L_first_bar_Start) / (Nstart - 1)  ' calculated spacing at the start
+            Else
+                Nstart = 1 ' only the first stirrup, at ShearReinfPosition(0)
             End If
             If Ltemp_critR > 0 Then
                 S_end = MyBeam.Sections(2).Sv_crit * MyGeneralInfo.ConvDX  ' Potential strring spacing (converted to m)
@@ -179,9 +181,10 @@ Partial Module MOD_RCsolver_Calculations
             pw_req = Return_pw_req_beam_EC8(V, MyBeam, b, d, fywd, MyCode, MyXML, MyI)
             S_calc = Return_sw_calc_EC8(Asw, pw_req, b, MyBeam.Sections(SectionIndex).Alpha) 'calculated spacing
 
+            ' Int rounds the calculated spacing down, so S_temp is never wider than S_calc.
+            S_temp = Int(S_calc)
+
             If Version_Show_Equations = True Then
-                ' Int rounds the calculated spacing down, so S_temp is never wider than S_calc.
-                S_temp = Int(S_calc)
 
                 MyXML.MyRow.Add("<row><c><x v='" & Reports.lstr(6135) & "S = " & Math.Round(S_calc, 3) & " cm'/></c></row>")
 
@@ -289,10 +292,10 @@ Partial Module MOD_RCsolver_Calculations
             Dim a As Double
 
             a = Math.Abs(Vclose) / Math.Abs(Vfar) ' ratio of Vclose/Vfar
-            ' Because a = |Vclose|/|Vfar|, this reduces to (|Vclose| + |Vfar|) · Lcrit / Lclear,
-            ' so swapping the two forces gives the same result. Example: Vclose 100, Vfar 50,
-            ' Lcrit 1, Lclear 5 gives a = 2 and 100·1·3/(2·5) = 30 = 150·1/5.
-            Return_V_in_Lcrit_distance_from_shear_diagram = Math.Abs(Vclose) * Lcrit * (1 + a) / (a * Lclear)
+            ' Because a = |Vclose|/|Vfar|, the drop over Lcrit reduces to (|Vclose| + |Vfar|) · Lcrit / Lclear,
+            ' and it is taken off |Vclose|. Example: Vclose 100, Vfar 50,
+            ' Lcrit 1, Lclear 5 gives a = 2, a drop of 100·1·3/(2·5) = 30 and 100 - 30 = 70.
+            Return_V_in_Lcrit_distance_from_shear_diagram = Math.Abs(Vclose) - Math.Abs(Vclose) * Lcrit * (1 + a) / (a * Lclear)
         End Function
         Public Function Return_sw_calc_EC8(ByRef Asw As Double, ByRef preq As Double, ByRef b As Double, ByRef a As Double) As Double
             Dim alpha As Double
