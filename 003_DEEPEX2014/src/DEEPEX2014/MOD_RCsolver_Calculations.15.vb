@@ -143,10 +143,10 @@ Partial Module MOD_RCsolver_Calculations
                 Dim root1, root2 As Double
 
 
-                ' When no roots are found this branch is empty, so nothing below is written for
-                ' the column.
+                ' When no roots are found confinement does not limit the spacing, so the load
+                ' based spacing and the caps govern.
                 If Not Solve_Quadratic(root1, root2, test_a, test_b, test_c) Then
-
+                    Ls = Double.MaxValue
                 Else
                     ' The smaller positive root is the widest spacing that still meets the
                     ' confinement demand. With the roots 100 and 24 this keeps 24.
@@ -157,13 +157,14 @@ Partial Module MOD_RCsolver_Calculations
                     ElseIf root1 <= 0 And root2 > 0 Then
                         Ls = root2
                     Else 'both roots zero so no more control of shear requeirements
-                        ' Leaving here skips the spacings, the section values and the link
-                        ' position table for this column.
-                        Exit Sub
+                        ' Confinement does not limit the spacing, so the load based spacing and
+                        ' the caps govern.
+                        Ls = Double.MaxValue
                     End If
-                    ' Ls is rounded to whole units, like the load based spacing and the caps it is
+                End If
+                    ' Ls is truncated to whole units, like the load based spacing and the caps it is
                     ' compared with.
-                    Ls = Math.Round(Ls, 0)
+                    Ls = Int(Ls)
 
                     Dim Smin As Double = Ls
 
@@ -204,7 +205,7 @@ Partial Module MOD_RCsolver_Calculations
                     MyCols(Column_Index).Sections(0).Sh_crit = S_req_shear_max_crit
 
                     If Version_Show_Equations Then
-                        TempRow = "<row><c><x v='" & lstr(6141) & MyCols(Column_Index).Sections(0).Rv.Name & "/" & MyCols(Column_Index).Sections(0).Sh_crit & " '/></c></row>"
+                        TempRow = "<row><c><x v='" & lstr(6141) & MyCols(Column_Index).Sections(0).Rv.Name & "/" & MyCols(Column_Index).Sections(0).Sh_crit * 10 & " '/></c></row>"
                         MyXML.MyRow.Add(TempRow)
                     End If
 
@@ -252,7 +253,6 @@ Partial Module MOD_RCsolver_Calculations
                     Dim Ltemp_rest As Double = Ltot - 2 * Ltemp_crit - MyCols(Column_Index).L_offser_Start - MyCols(Column_Index).L_offset_End - MyCols(Column_Index).L_first_bar_End - MyCols(Column_Index).L_first_bar_Start
 
                     Calculate_shear_reinf_possition_table_columns(MyCols(Column_Index), Ltot, Ltemp_crit, Ltemp_rest, MyGeneralInfo)
-                End If
             End With
 
         End Sub
@@ -432,7 +432,7 @@ Partial Module MOD_RCsolver_Calculations
 
         Public Function Return_Temp_A1_parameter_shear_EC8(ByRef b0 As Double, ByRef h0 As Double, ByRef nn As Double, ByRef nb As Double) As Double
 
-            Return 1 - ((((b0) / (nn - 1) * h0) + ((h0) / (nb - 1) * b0)) / 3)
+            Return 1 - ((((b0) / (nn - 1) / h0) + ((h0) / (nb - 1) / b0)) / 3)
         End Function
 
         Public Function Return_temp_A2_parameter_Shear_EC8(ByRef MyCol As ConcreteElement, ByRef Lwd As Double, ByRef Aswd As Double, ByRef fyd As Double,
@@ -485,10 +485,10 @@ Partial Module MOD_RCsolver_Calculations
         End Function
         Public Function Return_mf_EC8(ByRef TC As Double) As Double
 
-            ' Example: q_behavior 3, T_in_Frame_plane 0.5 and TC 0.6 give 1 + 5·1.2 = 7. With TC ≤
+            ' Example: q_behavior 3, T_in_Frame_plane 0.5 and TC 0.6 give 1 + 4·1.2 = 5.8. With TC ≤
             ' 0.5 the result is 5.
             If TC > T_in_Frame_plane Then
-                Return (1 + (2 * q_behavior - 1) * TC / T_in_Frame_plane)
+                Return (1 + 2 * (q_behavior - 1) * TC / T_in_Frame_plane)
             Else
 
                 Return (2 * q_behavior - 1)
@@ -522,16 +522,16 @@ Partial Module MOD_RCsolver_Calculations
                 Case 0, 1 ' DCM
 
                     ' Example with ConvDX 1: H 0.40, Tw 0.30 and Hclear 3.0 give max(0.40, 0.45,
-                    ' 0.60) = 0.60. DCH gives max(0.60, 0.6, 0.60) = 0.60.
+                    ' 0.50) = 0.50. DCH gives max(0.60, 0.6, 0.50) = 0.60.
                     Lcrit = Math.Max(MyCol.Sections(0).H * MyGeneralInfo.ConvDX, MyCol.Sections(0).Tw * MyGeneralInfo.ConvDX)
                     Lcrit = Math.Max(Lcrit, lMin) 'Lcrit = Max(h,Lcrit,0.45)
-                    Lcrit = Math.Max(Lcrit, Hclear / 5)
+                    Lcrit = Math.Max(Lcrit, Hclear / 6)
 
                 Case 2 'DCH
 
                     Lcrit = Math.Max(1.5 * MyCol.Sections(0).H * MyGeneralInfo.ConvDX, 1.5 * MyCol.Sections(0).Tw * MyGeneralInfo.ConvDX)
                     Lcrit = Math.Max(Lcrit, lDCH) 'Lcrit= Max(1.5h,0.6,Lcrit)
-                    Lcrit = Math.Max(Lcrit, Hclear / 5)
+                    Lcrit = Math.Max(Lcrit, Hclear / 6)
 
             End Select
 
