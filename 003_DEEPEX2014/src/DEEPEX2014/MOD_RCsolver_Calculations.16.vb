@@ -186,7 +186,7 @@ Partial Module MOD_RCsolver_Calculations
                 By_M_Factor_Top_X = 1
                 By_M_Factor_Top_Y = 1
                 By_M_Factor_Bot_X = If(Sum_MRD_beam_X <> 0, Min(1, Abs(MRD_col_Bot_X / Sum_MRD_beam_X)), 1)
-                By_M_Factor_Bot_Y = If(Sum_MRD_beam_Y <> 0, Min(1, MRD_col_Bot_Y / Sum_MRD_beam_Y), 1)
+                By_M_Factor_Bot_Y = If(Sum_MRD_beam_Y <> 0, Min(1, Abs(MRD_col_Bot_Y / Sum_MRD_beam_Y)), 1)
             End If
             '-----------------------------------------------------------------------------------------------------------
             'V_X is derived from moment and shear equilibrium of the column in X direction
@@ -298,6 +298,7 @@ Partial Module MOD_RCsolver_Calculations
                     Dim S_max As Double = ACI_Column_ShearTies_MaxSpacing(MyCE, MyCE.Rv, MyXML, MyI)
                     If S_max < s_min Then
                         Call MyXML.Add_SimpleEqual("Set shear reinforcement spacing to S", "max", Round(S_max, MyI.RoundDX), MyI.UnitD)
+                        s_min = S_max
                     End If
                     MyCE.Sh = s_min
                     MyCE.Sh_crit = s_min
@@ -319,6 +320,7 @@ Partial Module MOD_RCsolver_Calculations
                     Dim S_max As Double = ACI_Column_ShearTies_MaxSpacing(MyCE, MyCE.Rv, MyXML, MyI)
                     If S_max < s_min Then
                         Call MyXML.Add_SimpleEqual("Set shear reinforcement spacing to S", "max", Round(S_max, MyI.RoundDX), MyI.UnitD)
+                        s_min = S_max
                     End If
                 End If
                 ' Round to 0 digits uses .NET's default banker's rounding: 152.5 becomes 152 and

@@ -378,6 +378,7 @@ Partial Module MOD_RCsolver_Calculations
                     Dim MaxS As Double = ACI_Column_ShearTies_MaxSpacing(MyCE, MyCE.Rv, MyXML, MyI)
                     If MaxS < SmallestS1 Then
                         MyXML.Add_SimpleEqual("Set shear reinforcement spacing to S", "max", Math.Round(MaxS, MyI.RoundDX), MyI.UnitD)
+                        SmallestS1 = MaxS
                     End If
 
                     MyCE.Sh = SmallestS1
@@ -404,6 +405,7 @@ Partial Module MOD_RCsolver_Calculations
                     Dim MaxS As Double = ACI_Column_ShearTies_MaxSpacing(MyCE, MyCE.Rv, MyXML, MyI)
                     If MaxS < SmallestS1 Then
                         MyXML.Add_SimpleEqual("Set shear reinforcement spacing to S", "max", Math.Round(MaxS, MyI.RoundDX), MyI.UnitD)
+                        SmallestS1 = MaxS
                     End If
                 End If
 
@@ -512,6 +514,7 @@ Partial Module MOD_RCsolver_Calculations
                     Dim MaxS As Double = ACI_Column_ShearTies_MaxSpacing(MyCE, MyCE.Rv, MyXML, MyI)
                     If MaxS < SmallestS1 Then
                         MyXML.Add_SimpleEqual("Set shear reinforcement spacing to S", "max", Math.Round(MaxS, MyI.RoundDX), MyI.UnitD)
+                        SmallestS1 = MaxS
                     End If
 
                     MyCE.Sh = SmallestS1
@@ -539,6 +542,7 @@ Partial Module MOD_RCsolver_Calculations
                     Dim MaxS As Double = ACI_Column_ShearTies_MaxSpacing(MyCE, MyCE.Rv, MyXML, MyI)
                     If MaxS < SmallestS1 Then
                         MyXML.Add_SimpleEqual("Set shear reinforcement spacing to S", "max", Math.Round(MaxS, MyI.RoundDX), MyI.UnitD)
+                        SmallestS1 = MaxS
                     End If
                 End If
 
