@@ -158,7 +158,7 @@ Partial Module MOD_RCsolver_Calculations
                                          MRDxx_top, alpha, True)
 
                     Call Calc_MSDy_for_each_column(N_cd, N_cf, Mxx_max_c(3), Mxx_max_d(3), _
-                                         MRDxx_bot, alpha, False)
+                                         MRDxx_top, alpha, False)
 
                     Call Calc_MSDy_for_each_column(N_cd, N_cf, Myy_max_c(4), Myy_max_d(4), _
                                          MRDxx_bot, alpha, True)
@@ -245,7 +245,7 @@ Partial Module MOD_RCsolver_Calculations
                                                     Case 4
                                                         MyXML.MyRow.Add("<row><c><x v='" & lstr(6420) & " (-)'/></c></row>")
                                                 End Select
-                                                MyXML.MyRow.Add("<row><c><x v='M'/><s v='sd,y'/><x v=' = " & Myy_max_d(j) & " ,M'/><s v='sd,x'/><x v=' = " & Mxx_max_d(j) & " ,N =" & N_cd & " ,omega =" & Math.Round(omega_bot(j), 4) & "'/></c></row>")
+                                                MyXML.MyRow.Add("<row><c><x v='M'/><s v='sd,y'/><x v=' = " & Myy_max_d(j) & " ,M'/><s v='sd,x'/><x v=' = " & Mxx_max_d(j) & " ,N =" & N_cf & " ,omega =" & Math.Round(omega_bot(j), 4) & "'/></c></row>")
                                             End If
                                             omega_down = Math.Max(omega_down, omega_bot(j))
                                         Next
