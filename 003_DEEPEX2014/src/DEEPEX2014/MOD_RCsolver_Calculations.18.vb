@@ -227,8 +227,9 @@ Partial Module MOD_RCsolver_Calculations
             Else
                 D_mm *= 25.4
             End If
-            ' Size factor. D_mm 250 gives 1 + √0.8 ≈ 1.894. No upper limit is applied here.
+            ' Size factor. D_mm 250 gives 1 + √0.8 ≈ 1.894. It is capped at 2.0.
             Ksk = 1 + Math.Sqrt(200 / D_mm)
+            Ksk = Math.Min(Ksk, 2.0)
             Dim kvezkFix = 0.1
             Dim sigma_scpMPa As Double
             ' σcp is divided by ConvFY first and only then converted to MPa.
@@ -243,11 +244,11 @@ Partial Module MOD_RCsolver_Calculations
             Dim MyConst As Double
             ' The constant for the minimum stress drops once the depth exceeds 600 mm.
             If D_mm <= 600 Then
-                MyConst = 0.00525
+                MyConst = 0.0525 / MyCode.gConc
             Else
-                MyConst = 0.00375
+                MyConst = 0.0375 / MyCode.gConc
             End If
-            ' Lower bound on the stress. With k 1.894 and fck 30: 0.00525·2.607·5.477 ≈ 0.075 MPa.
+            ' Lower bound on the stress. With γc 1.5, k 1.894 and fck 30: 0.035·2.607·5.477 ≈ 0.500 MPa.
             Min_part = MyConst * Ksk ^ 1.5 * Math.Sqrt(fckMPa)
             Vrdc = Math.Max(Vrdc, Min_part)
 
@@ -582,10 +583,10 @@ Partial Module MOD_RCsolver_Calculations
             coeff1 = UnitConvert(1).Dx / UnitConvert(MyI.UnitSystem - 1).Dx
 
             If MinShearReinfNeeded = False Then
-                ' RStop(0).C is subtracted negated, so the depth used here is H + C.
-                Vumax = Math.Min(0.5 * (C.H - (-C.RStop(0).C)) * MyI.ConvFY, 30 * coeff1)
+                ' RStop(0).C is subtracted, so the depth used here is H − C.
+                Vumax = Math.Min(0.5 * (C.H - C.RStop(0).C) * MyI.ConvFY, 30 * coeff1)
             Else
-                Vumax = Math.Min(0.75 * (C.H - (-C.RStop(0).C)) * MyI.ConvFY, 50 * coeff1)
+                Vumax = Math.Min(0.75 * (C.H - C.RStop(0).C) * MyI.ConvFY, 50 * coeff1)
             End If
             AS_Max_Shear_Reinf_Spacing = Vumax
 
