@@ -287,9 +287,9 @@ Partial Module MOD_RCsolver_Calculations
             End If
             s = 600 / a - 2.5 * b
             MyXML.Add_TwoParameterFractionMergeOneParameter("Max. tension reinforcement spacing s", "", "15 x 40000", "", "f", "s.psi", "-", "2.5 c", "c", Math.Round(s, 3) & "in", " Eq. 10-4")
-            ' The result is never below 480/a. With fy = 60 ksi, a = 40; cover 2.0 and a 0.5 bar
-            ' give b = 1.75 and s = 15 - 4.375 = 10.625, then 480/40 = 12 returns 12.
-            s = Math.Max(s, 480 / (a)) 'Eq.10-4 max s
+            ' The result is never above 480/a. With fy = 60 ksi, a = 40; cover 2.0 and a 0.5 bar
+            ' give b = 1.75 and s = 15 - 4.375 = 10.625, then 480/40 = 12 leaves 10.625.
+            s = Math.Min(s, 480 / (a)) 'Eq.10-4 max s
             MyXML.Add_TwoParameterFraction("Max. tension reinforcement spacing greater than s", "", "12 x 40000", "", "f", "s.psi", Math.Round(s, 3) & "in", " Eq. 10-4")
             If MyI.UnitSystem > 1 Then
                 s = s * UnitConvert(0).D / UnitConvert(MyI.UnitSystem - 1).D
