@@ -254,12 +254,12 @@ Partial Module MOD_RCsolver_Calculations
             Return FIBERVC
         End Function
         Public Function AREMA_2015_Shear_stress_vc(ByRef fc As Double, ByRef MyXML As MyXML_Result, ByRef Av As Double, ByRef Avmin As Double, ByRef Nu As Double, ByRef Ag As Double, ByRef pw As Double, ByRef d As Double, ByRef MyI As ProjectInformation, ByRef Mu As Double, ByRef Vu1 As Double) As Double
-            Dim FC1 As Double = fc, Nu1 As Double = Nu, Rv As Double, Grp As Double = Ag, D1 As Double = d, Mu1 As Double = Mu
+            Dim FC1 As Double = fc, Nu1 As Double = Nu, Rv As Double, Grp As Double = Ag, D1 As Double = d, Mu1 As Double = Mu, Vu2 As Double = Vu1
             Dim Bvs As Double
             If MyI.UnitSystem > 1 Then
                 FC1 *= UnitConvert(MyI.UnitSystem - 1).fc / UnitConvert(0).fc
                 Nu1 *= UnitConvert(MyI.UnitSystem - 1).F / UnitConvert(0).F
-                Vu1 = Vu1 * (UnitConvert(MyI.UnitSystem - 1).F / UnitConvert(0).F)
+                Vu2 = Vu2 * (UnitConvert(MyI.UnitSystem - 1).F / UnitConvert(0).F)
                 Grp *= UnitConvert(MyI.UnitSystem - 1).A / UnitConvert(0).A
                 D1 *= UnitConvert(MyI.UnitSystem - 1).D / UnitConvert(0).D
                 Mu1 *= UnitConvert(MyI.UnitSystem - 1).M / UnitConvert(0).M
@@ -267,7 +267,7 @@ Partial Module MOD_RCsolver_Calculations
             Nu1 *= 1000
             FC1 *= 1000
             Mu1 *= 1000
-            Vu1 = Vu1 * 1000
+            Vu2 = Vu2 * 1000
 
             MyXML.Add_SimpleEqual("converted f", "c", Math.Round(FC1, 2), " psi")
 
@@ -286,7 +286,7 @@ Partial Module MOD_RCsolver_Calculations
                 If Mu <> 0 Then
                     ' The Vu·d/Mu ratio is limited to 1. The test on Mu matches Mu1, since both
                     ' are zero together.
-                    alfaa = Math.Abs((Vu1 * D1 / (Mu1 * 12)))
+                    alfaa = Math.Abs((Vu2 * D1 / (Mu1 * 12)))
                     alfaa = Math.Min(alfaa, 1)
                     MyXML.Add_FractionTwoByOne("r", "1", "V", "u", "", "d", "", "", "M", "u", "", Math.Round(alfaa, 3), " but smaller than one")
                 End If

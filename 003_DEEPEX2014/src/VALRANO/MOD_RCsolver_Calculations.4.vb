@@ -180,7 +180,7 @@ Partial Module MOD_RCsolver_Calculations
                                                                               ByRef d As Double, 'effective depth of concrete in inches
                                                                               ByRef MyI As MODprojectInfo.ProjectInformation,
                                                                               ByRef Mu As Double,
-                                                                              ByRef Vu1 As Double, ByVal TreatAsSlab As Boolean) As Double
+                                                                              ByVal Vu1 As Double, ByVal TreatAsSlab As Boolean) As Double
 
             Dim f As Double = fc
             Dim N As Double = Nu
@@ -193,8 +193,6 @@ Partial Module MOD_RCsolver_Calculations
                 'now, adjust units
                 f *= UnitConvert(MyI.UnitSystem - 1).fc / UnitConvert(0).fc
                 N *= UnitConvert(MyI.UnitSystem - 1).F / UnitConvert(0).F
-                ' Vu1 is passed ByRef, so this conversion and the scaling by 1000 below also
-                ' change the caller's variable.
                 Vu1 *= UnitConvert(MyI.UnitSystem - 1).F / UnitConvert(0).F
                 Ag1 *= UnitConvert(MyI.UnitSystem - 1).A / UnitConvert(0).A
                 d1 *= UnitConvert(MyI.UnitSystem - 1).D / UnitConvert(0).D
