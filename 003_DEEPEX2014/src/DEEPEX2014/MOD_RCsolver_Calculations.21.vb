@@ -46,6 +46,8 @@ Partial Module MOD_RCsolver_Calculations
                 Av *= UC.A
                 Ag *= UC.A
                 SmaxBar *= UC.Dx
+                De *= UC.Dx
+                Acv *= UC.A
             End If
 
 
@@ -108,7 +110,7 @@ Partial Module MOD_RCsolver_Calculations
 
             MyXML.Add_SimpleEqual(GREEK_TAU, "c.max", CStr(Round(tcmax, 3)), " MPa max. shear stress from Table 20")
             ' Upper limit from Table 20 shear stress over the same shear area.
-            Dim Vcap As Double = tcmax * Acv
+            Dim Vcap As Double = tcmax * Acv * MyOUT.ConvFY
             MyXML.Add_TwoParameterMultiply("V", "max", GREEK_TAU, "c.max", "A", "g", Round(Vcap, MyOUT.RoundF), MyOUT.UnitF & " max permitted shear strength")
             Dim Vn As Double = Vs + Vc
             MyXML.Add_TwoParameterAdd("V", "u.cap", "V", "s", "V", "c", CStr(Round(Vn, 3)), "kN")
@@ -152,7 +154,7 @@ Partial Module MOD_RCsolver_Calculations
                     ' what comes back through Smax1.
                     If Vreq > 0 Then
                         'calculate Smax
-                        Smax = Min(0.75 * De, 30)
+                        Smax = Min(0.75 * De, 30 / 2.54)
                         MyXML.Add_TwoParameterMinComma("Max shear bar spacing S", "max", "0.75 d", "", "30 cm", "", Round(Smax, 3), "cm")
                         Smax = Min(Smax, SmaxBar)
                         MyXML.Add_TwoParameterMinComma("Max shear bar spacing S", "max", "S", "max", "16 min bar size", "", Round(Smax, 3), "cm")
@@ -186,6 +188,7 @@ Partial Module MOD_RCsolver_Calculations
                                     Vn = Vs + Vc
                                     OUTtext &= "Shear reinf. size exceeds slab thickness/8." & vbCrLf
                                     MyXML.Add_SimpleText("Shear reinf. size exceeds slab thickness/8.m, does not meet IS456 requirements.")
+                                    GoTo OutStep
                                 End If
 
 
@@ -211,7 +214,7 @@ OutStep:
             If MyU <> eUnit.ImperialLbsInch Then
                 Vn *= 1 / UC.F
                 Smax1 = Smax1 * (1 / UC.Dx)
-                MyXML.Add_SimpleEqual("Max. shear reinforcement spacing S", "max", CStr(Round(Smax, MyI.RoundDX)), MyI.UnitD)
+                MyXML.Add_SimpleEqual("Max. shear reinforcement spacing S", "max", CStr(Round(Smax1, MyI.RoundDX)), MyI.UnitD)
                 MyXML.Add_SimpleEqual(GREEK_PHI & "V", "n", CStr(Round(Vn, 3)), MyI.UnitF)
             End If
             Return Vn
