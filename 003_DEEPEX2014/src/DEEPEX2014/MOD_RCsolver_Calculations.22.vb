@@ -186,7 +186,7 @@ Partial Module MOD_RCsolver_Calculations
                         If Smax0 > Smax Then
                             V_RebarIsGood = False
                             MeetsSmax = False
-                            phiVn = Vs + Vc / 2
+                            phiVn = 0
                             OUTtext &= ("Shear reinf. spacing greater than d/2." & vbCrLf)
                             MyXML.Add_SimpleText("Shear spacing is greater than 0.5d or 24inches, does not meet ACI requirements.")
                             MyXML.Add_SimpleText("Shear capacity strength set to zero.")
@@ -198,8 +198,8 @@ Partial Module MOD_RCsolver_Calculations
                         If Smax0 > Smax Then
                             V_RebarIsGood = False
                             MeetsSmax = False
-                            phiVn = Vs + Vc / 2
-                            OUTtext = ("Shear reinf. spacing greater than d/4." & vbCrLf)
+                            phiVn = 0
+                            OUTtext &= ("Shear reinf. spacing greater than d/4." & vbCrLf)
                             MyXML.Add_SimpleText("Shear spacing is greater than 0.25d or 12inches, does not meet ACI requirements.")
                             MyXML.Add_SimpleText("Shear capacity strength set to zero.")
                             GoTo ExitCheck
@@ -224,7 +224,7 @@ ExitCheck:
             If MyU >= 2 Then
                 phiVn = phiVn * (1 / iUnitConv.F)
                 Smax1 = Smax1 * (1 / iUnitConv.Dx)
-                MyXML.Add_SimpleEqual("Max. shear reinforcement spacing S", "max", Math.Round(Smax, MyI.RoundDX), MyI.UnitD)
+                MyXML.Add_SimpleEqual("Max. shear reinforcement spacing S", "max", Math.Round(Smax1, MyI.RoundDX), MyI.UnitD)
                 MyXML.Add_SimpleEqual(GREEK_PHI + "V", "n", Math.Round(phiVn, 3), MyI.UnitF)
             End If
 

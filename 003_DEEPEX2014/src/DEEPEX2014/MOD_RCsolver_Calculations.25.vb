@@ -247,7 +247,7 @@ Partial Module MOD_RCsolver_Calculations
                         If S > Smax1Local Then
                             V_RebarIsGood = False
                             MeetsSmax = False
-                            Vr_circol = Vscirc + Vc / 2
+                            Vr_circol = 0
                             OUTtext = OUTtext & "Shear reinf. spacing greater than d/2." & vbCrLf
                             MyXML.Add_SimpleText("Shear spacing is greater than 0.5d or 24inches, does not meet ACI requirements.")
                             MyXML.Add_SimpleText("Shear capacity strength set to zero.")
@@ -260,7 +260,7 @@ Partial Module MOD_RCsolver_Calculations
                         If S > Smax1Local Then
                             V_RebarIsGood = False
                             MeetsSmax = False
-                            Vr_circol = Vscirc + Vc / 2
+                            Vr_circol = 0
 
                             OUTtext = OUTtext & "Shear reinf. spacing greater than d/4." & vbCrLf
                             MyXML.Add_SimpleText("Shear spacing is greater than 0.25d or 12inches, does not meet ACI requirements.")

@@ -181,9 +181,7 @@ Partial Module MOD_RCsolver_Calculations
 
                         V_RebarIsGood = False
                         MeetsSmax = False
-                        ' The report states zero, but the value returned here is Vs + Vc / 2.
-                        ' Callers must rely on V_RebarIsGood.
-                        Vu2 = Vs + Vc / 2
+                        Vu2 = 0
                         OUTtext = OUTtext & "Shear reinf. spacing greater than d/2." & vbNewLine
 
                         MyXML.Add_SimpleText("Shear spacing is greater than 0.5d or 24inches, does not meet ACI requirements.")
@@ -226,8 +224,8 @@ Partial Module MOD_RCsolver_Calculations
 
                         V_RebarIsGood = False
                         MeetsSmax = False
-                        Vu2 = Vs + Vc / 2
-                        OUTtext = "Shear reinf. spacing greater than d/4." & vbNewLine
+                        Vu2 = 0
+                        OUTtext = OUTtext & "Shear reinf. spacing greater than d/4." & vbNewLine
 
                         MyXML.Add_SimpleText("Shear spacing is greater than 0.25d or 12inches, does not meet ACI requirements.")
                         MyXML.Add_SimpleText("Shear capacity strength set to zero.")

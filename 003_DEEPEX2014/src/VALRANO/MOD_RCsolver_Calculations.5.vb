@@ -139,7 +139,7 @@ Partial Module MOD_RCsolver_Calculations
                         If Av_a > Smax Then
                             V_RebarIsGood = False
                             MeetsSmax = False
-                            Vn = Vs + P_concrete / 2
+                            Vn = 0
                             OUTtext &= "Shear reinf. spacing greater than d/2." & vbCrLf
 
                             MyXML.Add_SimpleText("Shear spacing is greater than 0.5d or 24inches, does not meet ACI requirements.")
@@ -171,8 +171,8 @@ Partial Module MOD_RCsolver_Calculations
                         If Av_a > Smax Then
                             V_RebarIsGood = False
                             MeetsSmax = False
-                            Vn = Vs + P_concrete / 2
-                            OUTtext = "Shear reinf. spacing greater than d/4." & vbCrLf
+                            Vn = 0
+                            OUTtext &= "Shear reinf. spacing greater than d/4." & vbCrLf
                             MyXML.Add_SimpleText("Shear spacing is greater than 0.25d or 12inches, does not meet ACI requirements.")
                             MyXML.Add_SimpleText("Shear capacity strength set to zero.")
                             GoTo 2
