@@ -109,8 +109,8 @@ Partial Module MOD_RCsolver_Calculations
             ' k.
             F2 = PHI_vc * 8 * Math.Sqrt(TEMPsection.Fc * 1000) * Avc_ / 1000
             MyXML.Add_ThreeParameterMerge("V", "2", GREEK_PHI + "v 8", , , , , "f", "c", "0.5", , "A", "vc", , , Math.Round(F2, 2), "k")
-            ' Vlimit_ adds the unfactored Vc_ to the factored F2.
-            Vlimit_ = Vc_ + F2
+            ' Vlimit_ adds the factored vc_Max_ to the factored F2.
+            Vlimit_ = vc_Max_ + F2
 
             MyXML.Add_TwoParameterAdd("V", "cap", GREEK_PHI + "V", "c", "V", "2", Math.Round(Vlimit_, 2), "k")
             Vcap_ = Vs_ + vc_Max_
@@ -142,10 +142,10 @@ Partial Module MOD_RCsolver_Calculations
                         If MY_Sv_ > Smax_ Then
                             V_RebarIsGood = False
                             MeetsSmax = False
-                            ' The report says zero, but this path returns Vs_ plus half of φVc.
+                            ' This path returns zero, as the report says.
                             ' The GoTo skips the V_RebarIsGood = True below, so the flag stays
                             ' False.
-                            PHI_v = Vs_ + vc_Max_ / 2
+                            PHI_v = 0
                             OUTtext += "Shear reinf. spacing greater than d/2." & vbNewLine
 
                             MyXML.Add_SimpleText("Shear spacing is greater than 0.5d or 24inches, does not meet ACI requirements.")
@@ -161,9 +161,8 @@ Partial Module MOD_RCsolver_Calculations
                         If MY_Sv_ > Smax_ Then
                             V_RebarIsGood = False
                             MeetsSmax = False
-                            ' Unlike the d/2 case, this failure path keeps the full φVc in the
-                            ' returned value.
-                            PHI_v = Vs_ + vc_Max_
+                            ' As in the d/2 case, this failure path returns zero.
+                            PHI_v = 0
                             OUTtext += "Shear reinf. spacing greater than d/4." & vbNewLine
 
                             MyXML.Add_SimpleText("Shear spacing is greater than 0.25d or 12inches, does not meet ACI requirements.")
