@@ -312,7 +312,7 @@ Partial Module MOD_NewDrawingFunctions
                         Case 0
                             imSoil = "c'= "
                             coh = Soils(MyB.MyLayers(i).LayerIndx).c
-                            fr = Soils(MyB.MyLayers(i).LayerIndx).FR
+                            fr = Math.Round(Soils(MyB.MyLayers(i).LayerIndx).FR, 2)
                         Case 1
                             imSoil = "Su="
                             coh = Soils(MyB.MyLayers(i).LayerIndx).Su
@@ -488,12 +488,12 @@ Partial Module MOD_NewDrawingFunctions
             DP.Handle.Y = Y1
         Else
             X = 0
-            Y1 = 0
+            Y1 = 20
             X1 = OffXj + (MyG.Xmax - myWL.X - myWL.W) * i1 * ScaleX
             DP.ActualX = myWL.X + myWL.W
             If UseCustomXLIMs = True Then
-                X = OffXj + (XcR1 - myWL.X - myWL.W) * i1 * ScaleX
-                DP.ActualX = XcR1
+                X1 = OffXj + (XcR1 - myWL.X - myWL.W) * i1 * ScaleX
+                DP.ActualX = myWL.X + myWL.W
             End If
             Y = Y1
             ' The right side uses Zexc, while the left side uses Z.
@@ -576,6 +576,7 @@ Partial Module MOD_NewDrawingFunctions
         DP.Y(9) = MyY + 1
         P.Dispose()
         sb.Dispose()
+        aPath.Dispose()
     End Sub
     ''' <summary>
     ''' Draws a footing as a column of length L*SCLy on top of a pad, for stage MyN, with optional
@@ -633,12 +634,12 @@ Partial Module MOD_NewDrawingFunctions
         hL = F.L * SCLy
         y2 = yoffset + hL
 
-        x2 = xoffset - 0.5 * myW * SCLx
         w = myW * SCLx
         w = Math.Max(w, 5)
+        x2 = xoffset - 0.5 * w
         hT = Math.Max(F.T * SCLy, 5)
         y3 = y2 + hT
-        x3 = xoffset + 0.5 * myW * SCLx
+        x3 = xoffset + 0.5 * w
         sb.Color = Color.LightGray
         P.DashStyle = Drawing2D.DashStyle.Dash
         P.Color = Color.Gray
@@ -717,6 +718,7 @@ Partial Module MOD_NewDrawingFunctions
         MyFont.Dispose()
         sb.Dispose()
         sbText.Dispose()
+        aPath.Dispose()
     End Sub
 
 
