@@ -21,3 +21,56 @@ Public Class SpokenNumberTests
         Assert.Equal(New List(Of Double) From {42.0}, L)
     End Sub
 End Class
+
+''' <summary>
+''' Crews of the project schedule: crew lists loaded from the crew files and the crew density
+''' factor that slows production when crews crowd the work area.
+''' </summary>
+Public Class ProjectCrewTests
+
+    <Fact>
+    Public Sub ExcavationCrewFileLoadsEveryCrewLine()
+        ' A header and two crew lines give two rows.
+        Dim F = IO.Path.Combine(IO.Path.GetTempPath(), "EXCAVATION" & Guid.NewGuid.ToString("N") & ".txt")
+        IO.File.WriteAllText(F, "USD" & vbTab & "1" & vbTab & "2" & vbTab & "a" & vbTab & "b" & vbTab & "c" & vbTab & "d" & vbTab & "e" & vbCrLf &
+                                "E1" & vbTab & "Loader" & vbTab & "soil" & vbTab & "100" & vbTab & "CY" & vbTab & "0" & vbTab & "5" & vbCrLf &
+                                "E2" & vbTab & "Truck" & vbTab & "haul" & vbTab & "50" & vbTab & "CY" & vbTab & "0" & vbTab & "3" & vbCrLf)
+        Dim DT As New Data.DataTable
+        For Each c In {"ID", "Name", "DES", "UN"}
+            DT.Columns.Add(c, GetType(String))
+        Next
+        For Each c In {"MAT", "INST", "PROD"}
+            DT.Columns.Add(c, GetType(Double))
+        Next
+        Dim CUR As MOD_COST.Currency
+        Try
+            MOD_ProjectManagement.Open_Default_ExcavationCrews(DT, New DataGrid, F, CUR, 1, Nothing)
+        Finally
+            IO.File.Delete(F)
+        End Try
+        Assert.Equal(2, DT.Rows.Count)
+        Assert.Equal("E2", DT.Rows(1)(0))
+    End Sub
+
+    <Fact>
+    Public Sub CrewDensityCountsTheOwnCrewWhenTheOtherGroupIsIdle()
+        ' One bracing crew alone on 100 area units: 100 per crew between EF0 46 and EF1 232 gives
+        ' (100 - 46) / (232 - 46), not full efficiency.
+        Dim T As New MOD_ProjectManagement.ConstructionTeam
+        ReDim T.Crews(2)
+        For g = 0 To 2
+            T.Crews(g).IsActive = {g = 1}
+            T.Crews(g).EF0 = 46 : T.Crews(g).EF1 = 232 : T.Crews(g).UseEFF = True
+            ReDim T.Crews(g).SubCrews(3)
+            For s = 0 To 3
+                T.Crews(g).SubCrews(s).Crews = New MOD_ProjectManagement.Crew(0) {}
+                T.Crews(g).SubCrews(s).Ncrews = {1}
+                T.Crews(g).SubCrews(s).IsActive = {False}
+            Next
+        Next
+        Dim A As Double = 100
+        Dim C As New MOD_COST.COST
+        Dim Eff = MOD_ProjectManagement.CrewDensityEff(0, 1, 0, T, Nothing, Nothing, 0, C, A, False)
+        Assert.Equal((100.0 - 46) / (232 - 46), Eff, 9)
+    End Sub
+End Class
