@@ -74,3 +74,36 @@ Public Class ProjectCrewTests
         Assert.Equal((100.0 - 46) / (232 - 46), Eff, 9)
     End Sub
 End Class
+
+''' <summary>
+''' 3D perimeters drawn on the plan: orientation of the outline and the ground level at its nodes.
+''' </summary>
+Public Class Perimeter3DOutlineTests
+
+    <Fact>
+    Public Sub CounterClockwiseTriangleIsNotClockwise()
+        ' (0,0) -> (1,0) -> (0,1) turns counterclockwise.
+        Dim NN As New List(Of NODE)
+        For Each p In {New Double() {0, 0}, New Double() {1, 0}, New Double() {0, 1}}
+            NN.Add(New NODE With {.X = p(0), .Y = p(1)})
+        Next
+        Dim PER As New MOD_Perimeters3D.Perimeter3D(False)
+        For i = 0 To 2
+            PER.AddNode(i, "N" & i, False)
+        Next
+        Assert.False(PER.IsClockWise(NN, New List(Of MOD_Draw2DPlan.NODE_VAR)))
+    End Sub
+
+    <Fact>
+    Public Sub ElevationAtAPerimeterPointIsThatOfItsNode()
+        ' The first point of the outline is node 2, at elevation 7.
+        Dim P3 As New MOD_3D_Project.Project3D_Deep
+        For Each z In {1.0, 4.0, 7.0}
+            P3.NODES.Add(New NODE With {.Z = z})
+        Next
+        Dim PER As New MOD_Perimeters3D.Perimeter3D(False)
+        PER.AddNode(2, "N2", False)
+        PER.AddNode(0, "N0", False)
+        Assert.Equal(7.0, PER.ReturnElevationAtNode(0, P3), 9)
+    End Sub
+End Class
