@@ -107,3 +107,35 @@ Public Class Perimeter3DOutlineTests
         Assert.Equal(7.0, PER.ReturnElevationAtNode(0, P3), 9)
     End Sub
 End Class
+
+''' <summary>
+''' Values that go through unit changes and project files keep what the user entered.
+''' </summary>
+Public Class ProjectValueKeepingTests
+
+    <Fact>
+    Public Sub InfillTopElevationFollowsAUnitChange()
+        ' A fill top at elevation 10 becomes 20 when lengths are doubled, as the bottom does.
+        Dim Z As New MOD_QuayWallOptions.InfillZone With {.FillType = MOD_QuayWallOptions.InfillZone.FillType_ELEV, .FillDepthUser = 10}
+        Dim U As New ModMain.UnitConversion
+        U.L = 2 : U.F = 1 : U.M = 1 : U.S = 1
+        Z.ModifyUnits(U, False)
+        Assert.Equal(20.0, Z.ReturnFillTopElevation(0, 0), 9)
+    End Sub
+
+    <Fact>
+    Public Sub PiezometerSegmentOffsetKeepsItsFractionThroughAFile()
+        ' An offset of 2.5 is read back as 2.5.
+        Dim P As New MOD_PiezometerInstall.PiezometerInstall With {.Name = "PZ1"}
+        P.Segs.Add(New MOD_PiezometerInstall.PiezometerSeg With {.Name = "S1", .Offset = 2.5})
+        Dim SB As New Text.StringBuilder
+        Using W = Xml.XmlWriter.Create(SB)
+            P.WriteToXML(W, "0")
+        End Using
+        Dim D As New Xml.XmlDocument
+        D.LoadXml(SB.ToString)
+        Dim R As New MOD_PiezometerInstall.PiezometerInstall
+        R.ReadXML(D.DocumentElement.ChildNodes)
+        Assert.Equal(2.5, CDbl(R.Segs(0).Offset), 9)
+    End Sub
+End Class
