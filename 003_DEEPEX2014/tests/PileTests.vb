@@ -14,3 +14,40 @@ Public Class PileStructuralCodeTests
         Assert.Equal(0.36, timber.alpha_MAT, 9)
     End Sub
 End Class
+
+''' <summary>
+''' Wall axial capacity: the adhesion and API factors of the pile settings, and the axial loads
+''' that supports bring down the wall.
+''' </summary>
+Public Class WallAxialCapacityTests
+
+    <Fact>
+    Public Sub CohesionAtTheUpperLimitTakesTheLowerAdhesionFactor()
+        ' SI defaults: 0.8 up to c = 80, 0.5 from c = 160.
+        Dim PS As New MOD_Piles.PileSetting(2)
+        Assert.Equal(0.5, PS.AdhesionFactor(PS, 160.0), 9)
+    End Sub
+
+    <Fact>
+    Public Sub ApiFactorFallsBetweenTheLimits()
+        ' Unit system 2: 1 up to c = 24, 0.5 from c = 74; c = 49 lies halfway.
+        Dim PS As New MOD_Piles.PileSetting(2)
+        Assert.Equal(0.75, PS.API_Approach_2(49.0, 2), 9)
+    End Sub
+
+    <Fact>
+    Public Sub SupportLoadReachesEveryNodeBelowIt()
+        ' A tieback at EL 9 at 30 degrees pulling 100: every wall node below it carries 50.
+        Dim W As New MOD_WallResults.WallResults
+        W.RES.EL = {10.0, 8.0, 6.0}
+        W.S = 1
+        Dim SP As New MOD_Supports.Support With {.Type = 0, .Z = 9, .Angle = 30, .S = 1, .IsActive = {True}, .Fx = {100.0}}
+        Dim C As New MOD_SoilCodes.General_SoilCode(0)
+        C.S(0).F_DriveEarth = 1
+        Dim P(2) As Double
+        MOD_Piles.Calc_PileAxialSupports(0, W, P, New List(Of MOD_Supports.Support) From {SP}, 0, C, False, Nothing)
+        Assert.Equal(0.0, P(0), 9)
+        Assert.Equal(50.0, P(1), 9)
+        Assert.Equal(50.0, P(2), 9)
+    End Sub
+End Class
