@@ -51,3 +51,22 @@ Public Class WallAxialCapacityTests
         Assert.Equal(50.0, P(2), 9)
     End Sub
 End Class
+
+''' <summary>
+''' The stage summary table of a pile cap.
+''' </summary>
+Public Class PileCapSummaryTableTests
+
+    <Fact>
+    Public Sub MinimumSettlementKeepsTheDisplacementDigits()
+        ' Forces shown with 1 decimal, displacements with 3: a settlement of -0.01234 shows -0.012.
+        Dim R As New MOD_PileCapResults.PileCapResults
+        ReDim R.StageCapSummary(0)
+        R.StageCapSummary(0).Dzmin = -0.01234
+        Dim MyI As New MODprojectInfo.ProjectInformation
+        MyI.RoundF = 1
+        MyI.RoundDX = 3
+        Dim M = R.GenerateStageSummary(False, MyI, False)
+        Assert.Equal(CStr(-0.012), M(11, 0))
+    End Sub
+End Class
