@@ -70,3 +70,32 @@ Public Class PileCapSummaryTableTests
         Assert.Equal(CStr(-0.012), M(11, 0))
     End Sub
 End Class
+
+''' <summary>
+''' A helical pile changed to other length units.
+''' </summary>
+Public Class HelicalPileUnitsTests
+
+    Private Shared Function Feet() As UnitConversion
+        Dim U As UnitConversion
+        U.L = 0.3048 : U.Dx = 1 : U.rL = 2 : U.rDx = 2
+        Return U
+    End Function
+
+    <Fact>
+    Public Sub YCoordinateIsConverted()
+        Dim H As New MOD_PILE_DEEPFND.Helical_Pile With {.Y = 10}
+        H.ModifyUnits(Feet(), True)
+        Assert.Equal(3.05, H.Y, 9)
+    End Sub
+
+    <Fact>
+    Public Sub EverySectionOfAHelicalPileIsConverted()
+        Dim H As New MOD_PILE_DEEPFND.Helical_Pile
+        H.Li.Add(New MOD_Lsection.Lsection With {.Li = 0, .Lf = 10, .dL = 1})
+        H.Li.Add(New MOD_Lsection.Lsection With {.Li = 10, .Lf = 20, .dL = 1})
+        H.ModifyUnits(Feet(), True)
+        Assert.Equal(3.048, H.Li(0).Lf, 3)
+        Assert.Equal(6.096, H.Li(1).Lf, 3)
+    End Sub
+End Class
