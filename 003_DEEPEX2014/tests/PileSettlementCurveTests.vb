@@ -1,0 +1,38 @@
+Imports DEEPEX2014
+
+''' <summary>
+''' The pile analysis calculator's steps as the pile capacity run calls them: the pile cut to a
+''' trial penetration, the shaft resistance counted for installation torque, the steel lost to
+''' corrosion and the steel section a stress point is checked with.
+''' </summary>
+Public Class PileSettlementCurveTests
+
+    Public Sub New()
+        ' the unit conversions, as the program's start sets them
+        SetNewUnitConversions(UnitConvert)
+        ' an anchor's default section takes the first bar of the rebar list that the start loads
+        If MOD_Concrete.Rebars Is Nothing Then ReDim MOD_Concrete.Rebars(0)
+    End Sub
+
+    <Fact>
+    Public Sub ToeUpTrimSplitsAStraddlingTamperedSectionWithinItsKeptLength()
+        ' Driven from the toe (install method 2): 0-5, 5-15 tampered, 15-20, the bottom 10 kept.
+        ' The tampered section keeps 5; a tenth of it (0.5) goes to the section above, the rest
+        ' (4.5) stays tampered, then 5-10 follows.
+        Dim orig As New List(Of MOD_Lsection.Lsection)
+        orig.Add(New MOD_Lsection.Lsection(5, 0))
+        orig.Add(New MOD_Lsection.Lsection(10, 1) With {.Li = 5, .Lf = 15, .IsTampered = True, .PreviousSection = 0})
+        orig.Add(New MOD_Lsection.Lsection(5, 2) With {.Li = 15, .Lf = 20})
+        Dim pile As New MOD_PILE_DEEPFND.Helical_Pile
+        Dim C As New MOD_PileSettlementAnalysis.PileAnalysisCalculator
+        C.TrimPileTolInverse(orig, pile, 0, 10)
+
+        Assert.Equal(3, pile.Li.Count)
+        Assert.Equal(0.5, pile.Li(0).Lf, 5)
+        Assert.Equal(0.5, pile.Li(1).Li, 5)
+        Assert.Equal(4.5, pile.Li(1).dL, 5)
+        Assert.Equal(5.0, pile.Li(1).Lf, 5)
+        Assert.Equal(10.0, pile.Li(2).Lf, 5)
+    End Sub
+
+End Class
