@@ -35,4 +35,19 @@ Public Class PileSettlementCurveTests
         Assert.Equal(10.0, pile.Li(2).Lf, 5)
     End Sub
 
+    <Fact>
+    Public Sub TorqueShaftResistanceIsCountedOverTheShaftPerimeter()
+        ' Two points 2 apart with 10 and 14 integrate to 24 per unit perimeter; a 3 in shaft
+        ' (ConvDX 1/12) has a perimeter of 0.25 pi.
+        Dim H As New MOD_Helical.Helical_Anchor With {.Dp = 3}
+        Dim DS As New MOD_DesignSectionClass.DesignSection
+        DS.ProjectInfo = New MODprojectInfo.ProjectInformation With {.UnitSystem = 1, .ConvDX = 1 / 12}
+        Dim SP As New MOD_HelicalPileResults.StressPoint
+        SP.X = {0.0, 0.0}
+        SP.Z = {0.0, -2.0}
+        SP.tf_shaftForTorque = {10.0, 14.0}
+        Dim C As New MOD_PileSettlementAnalysis.PileAnalysisCalculator
+        Assert.Equal(24 * 0.25 * Math.PI, C.Return_ShaftForTorqueGEO(H, DS, SP), 6)
+    End Sub
+
 End Class
