@@ -50,4 +50,20 @@ Public Class PileSettlementCurveTests
         Assert.Equal(24 * 0.25 * Math.PI, C.Return_ShaftForTorqueGEO(H, DS, SP), 6)
     End Sub
 
+    <Fact>
+    Public Sub IccCoatingType2WithADesignLifeUnder16YearsLosesNoSteel()
+        ' ICC approach, protection type 2 (corrosion starts after 16 years), a 10 year temporary
+        ' support: no steel is lost yet.
+        Dim MyI As New MODprojectInfo.ProjectInformation With {.UnitSystem = 1}
+        Dim H As New MOD_Helical.Helical_Anchor
+        Dim HA As New MOD_HelicalPileAnalysisSettings.Helical_Analysis_Settings With {
+            .CorrosionApproach = MOD_PileSettlementAnalysis.Eh_Corr.ICC_AC358, .TimeDesign = 10}
+        Dim SP As New MOD_PILE_DEEPFND.Helical_Pile With {.ProtectionType = 2, .Tgalvanize = 0}
+        Dim RES As New MOD_HelicalPileResults.HelicalPileResults
+        ReDim RES.TlossSteel(0), RES.TlossProtect(0)
+        Dim C As New MOD_PileSettlementAnalysis.PileAnalysisCalculator
+        C.CalculateCorrosionThickness(0, H, HA, SP, RES, MyI)
+        Assert.Equal(0.0, RES.TlossSteel(0))
+    End Sub
+
 End Class
