@@ -66,4 +66,26 @@ Public Class PileSettlementCurveTests
         Assert.Equal(0.0, RES.TlossSteel(0))
     End Sub
 
+    ' A 2.375 in shaft (A 1.304, I 0.784) inside a welded 4.5 x 0.237 in pipe (A 3.17, I 7.23).
+    Private Shared Function ShaftInPipe() As MOD_Helical.Helical_Anchor
+        Dim H As New MOD_Helical.Helical_Anchor With {.A = 1.304, .I = 0.784, .HasExternalPipe = True}
+        H.ExternalPipe = New MOD_Helical.Pipe_Properties With {.Dp = 4.5, .Tp = 0.237, .A = 3.17, .I = 7.23, .Zxx = 4.3}
+        Return H
+    End Function
+
+    <Fact>
+    Public Sub PipeSectionWhoseWallCorrodesAwayKeepsTheShaft()
+        ' A steel loss of 1 in takes the whole pipe wall; the shaft's area and inertia remain.
+        Dim MyI As New MODprojectInfo.ProjectInformation With {.UnitSystem = 1}
+        Dim H = ShaftInPipe()
+        Dim RES As New MOD_HelicalPileResults.HelicalPileResults
+        ReDim RES.TlossSteel(0)
+        RES.TlossSteel(0) = 1.0
+        Dim B As New MOD_SteelBeams.SteelBeam
+        Dim C As New MOD_PileSettlementAnalysis.PileAnalysisCalculator
+        C.PassToSteelBeam(B, H, 0, CInt(MOD_ConcreteSections.SectionType.PIPESTEEL), RES, MyI)
+        Assert.Equal(1.304, B.A, 6)
+        Assert.Equal(0.784, B.Ixx, 6)
+    End Sub
+
 End Class
