@@ -88,4 +88,17 @@ Public Class PileSettlementCurveTests
         Assert.Equal(0.784, B.Ixx, 6)
     End Sub
 
+    <Fact>
+    Public Sub PipeSectionPolarMomentIsTheSumOfBothInertias()
+        ' No corrosion: the pipe section's I is 7.23 about both axes, so J = 14.46.
+        Dim MyI As New MODprojectInfo.ProjectInformation With {.UnitSystem = 1}
+        Dim H = ShaftInPipe()
+        Dim RES As New MOD_HelicalPileResults.HelicalPileResults
+        ReDim RES.TlossSteel(0)
+        Dim B As New MOD_SteelBeams.SteelBeam
+        Dim C As New MOD_PileSettlementAnalysis.PileAnalysisCalculator
+        C.PassToSteelBeam(B, H, 0, CInt(MOD_ConcreteSections.SectionType.PIPESTEEL), RES, MyI)
+        Assert.Equal(14.46, B.J, 6)
+    End Sub
+
 End Class
