@@ -89,7 +89,7 @@ Partial Module MOD_RCsolver_Calculations
             MyXML.Add_TwoParameterMultiply("V", "c2", Mod_Math.GREEK_PHI & "A", "c", "f", "vc2", Math.Round(vc2, 2), MyI.UnitF)
 
             'MOD Feb 12, 2020
-            Dim Vu_max As Double = ST2 + vc2
+            Dim Vu_max As Double = V2 + vc2
             MyXML.Add_TwoParameterAdd("V", "u.max", Mod_Math.GREEK_PHI & "V", "c", "V", "c2", Math.Round(Vu_max, MyI.RoundF + 1), MyI.UnitF)
 
             Vn = V_Rebar + V2
@@ -401,14 +401,14 @@ Partial Module MOD_RCsolver_Calculations
             ST1b = Min(ST1b, ST1a)
             MyXML.Add_TwoParameterMinComma("f", "vca", "f", "vc.1", "f", "vc.max", Math.Round(ST1b, 2), "MPa")
 
-            ST1c *= UnitConvert(1).fc / UnitConvert(MyI.UnitSystem - 1).fc
+            ST1c = ST1b * UnitConvert(1).fc / UnitConvert(MyI.UnitSystem - 1).fc
             MyXML.Add_SimpleEqual("Thus f", "vca", Math.Round(ST1c, MyI.RoundF), MyI.UnitFy)
 
-            ST1b *= ST1b * Rs
+            ST1b = ST1c * Rs
 
             MyXML.Add_TwoParameterMultiply("f", "vc", Rs, "", "f", "vca", Math.Round(ST1b, MyI.RoundF + 1), MyI.UnitFy)
 
-            Return ST1c
+            Return ST1b
         End Function
 
         Public Function CSA_23_2019_Shear_stress_vc_Slab(ByRef fc As Double, ByRef MyXML As MyXML_Result, ByRef Av As Double, ByRef Avmin As Double, ByRef Nu As Double, ByRef Ag As Double, ByRef pw As Double, ByRef d As Double, ByRef MyI As ProjectInformation) As Double
@@ -451,16 +451,16 @@ Partial Module MOD_RCsolver_Calculations
             MyXML.Add_TwoParameterMinComma("f", "vca", "f", "vc.1", "f", "vc.max", Math.Round(ST1b, 2), "MPa")
 
 
-            ST1c *= UnitConvert(1).fc / UnitConvert(MyI.UnitSystem - 1).fc
+            ST1c = ST1b * UnitConvert(1).fc / UnitConvert(MyI.UnitSystem - 1).fc
             MyXML.Add_SimpleEqual("Thus f", "vca", Math.Round(ST1c, MyI.RoundF), MyI.UnitFy)
 
 
-            ST1b *= ST1b * Rs
+            ST1b = ST1c * Rs
 
             'CHANGED. April 14, 2021. MODIFIED FOR INDEPENDENCE FROM BEAM BY CREATEING NEW FUNCTION. SEE CHAPTER 13
             MyXML.Add_TwoParameterMultiply("f", "vc", Rs, "", "f", "vca", Math.Round(ST1b, MyI.RoundF + 1), MyI.UnitFy & " Eq. 13.7")
 
-            Return ST1c
+            Return ST1b
         End Function
 
         Public Function CSA_23_2019_AvMin(ByRef fc As Double, ByRef MyXML As MyXML_Result, ByRef Avc As Double, ByRef CC As ConcreteCode, ByRef Sv As Double, ByRef fy As Double, ByRef d As Double, ByRef bw As Double, ByRef MyI As ProjectInformation) As Double
@@ -491,13 +491,13 @@ Partial Module MOD_RCsolver_Calculations
             MyXML.Add_TwoParameterLastParenthesesPower("Value of f", "vc1", "", "", "f", "c", "0.5", Math.Round(st1, 1), " psi")
 
             ' For fc = 25 MPa, bw = 300, Sv = 200 and fy = 400, Av.min = 0.06·5·300·200/400 = 45.
-            st1 = 0.06 * Math.Sqrt(fcE) * bw * Sv / fyE
+            st1 = 0.06 * Math.Sqrt(fcE) * bwE * SvE / fyE
             MyXML.Add_SimpleEqual("A", "v.min", "0.06 fc^0.5 Bw Sv/Fy = " & Math.Round(st1, 3), "cm2")
 
-            ' The result is converted back only for unit systems above 1, using UnitConvert(0) as
-            ' the base.
-            If MyI.UnitSystem > 1 Then
-                st1 *= UnitConvert(0).A / UnitConvert(MyI.UnitSystem - 1).A
+            ' The result is converted back from SI for every unit system other than 2, using
+            ' UnitConvert(1) as the base.
+            If MyI.UnitSystem <> 2 Then
+                st1 *= UnitConvert(1).A / UnitConvert(MyI.UnitSystem - 1).A
 
                 MyXML.Add_SimpleEqual("A", "v.min", Math.Round(st1, MyI.RoundA + 1), MyI.UnitA)
             End If
