@@ -15,10 +15,10 @@ Partial Module MOD_RCsolver_Calculations
             'Hslab in[mm] has to be converted into the units requested by the following equation
             '-------------------------------------------
             Dim Factor As Double, h As Double
-            ' h is the lesser of Hslab and this cap. The UCS branch uses the fixed 76.2, while the
-            ' metric branch scales 0.3 by ConvLD.
+            ' h is the lesser of Hslab and this cap. The UCS branch uses the 300 mm table end in
+            ' inches, while the metric branch scales 0.3 by ConvLD.
             If MyI.UnitSystem = UnitsSystem.UCS Then
-                Factor = 76.2
+                Factor = 300 * 0.03937007874015748
             Else
                 Factor = 0.3 * MyI.ConvLD
             End If
@@ -36,9 +36,9 @@ Partial Module MOD_RCsolver_Calculations
             If Tmin >= 240 Then
                 T1 = EC2_FireConcreteAdjust_Kc_T240(MyI) : check = 0
                 If Find_VALatX(T1, h, Val, check) Then Return Val
-                ' When the 240 min lookup fails, the result depends on Hslab. The 30 min branch
-                ' falls back to 0 instead.
-                Return 0.9 * Hslab
+                ' When the 240 min lookup fails, the result falls back to 0, as in the 30 min
+                ' branch.
+                Return 0
             ElseIf Tmin <= 30 Then
                 T1 = EC2_FireConcreteAdjust_Kc_T30(MyI) : check = 0
                 If Find_VALatX(T1, h, Val, check) Then Return Val
@@ -114,9 +114,10 @@ Partial Module MOD_RCsolver_Calculations
             T1.Add(New Dpoint() With {.X = 147.9838709677419 * myConv, .Y = 0.8831646734130636})
             T1.Add(New Dpoint() With {.X = 165.92741935483866 * myConv, .Y = 0.9264029438822448})
             T1.Add(New Dpoint() With {.X = 186.89516129032256 * myConv, .Y = 0.9632014719411224})
-            ' This table ends at 214.3 mm with Y = 1 and has no 300 mm point, unlike the shorter
-            ' durations.
+            ' The factor reaches 1 at 214.3 mm. The 300 mm point keeps it there for greater
+            ' depths, as in the shorter durations.
             T1.Add(New Dpoint() With {.X = 214.3145161290322 * myConv, .Y = 1})
+            T1.Add(New Dpoint() With {.X = 300 * myConv, .Y = 1})
 
             Return T1
         End Function
