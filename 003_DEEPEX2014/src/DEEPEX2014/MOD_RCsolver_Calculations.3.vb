@@ -72,7 +72,7 @@ Partial Module MOD_RCsolver_Calculations
 
                     Case 1
                         As_min = ACI_BeamMinReinforcement(tempD, As_calc, MyCE.Sections(Section_index).Fc, MyCE.Sections(Section_index).Fy, MyCE.Sections(Section_index), MyXML, IsTopOut, MyCode, MyI)
-                        If As_min < As_calc Then As_calc = As_min
+                        If As_min > As_calc Then As_calc = As_min
 
                     Case 3
 
@@ -87,6 +87,7 @@ Partial Module MOD_RCsolver_Calculations
                     Case 5
 
                 End Select
+                As_req = As_calc
 
                 MyXML.MyRow.Add("<row><c><x v='" & Reports.lstr(6121) & "A'/><s v='s,req'/><x v=' = " & As_calc & " cm'/><e v='2'/></c></row>")
 
@@ -110,7 +111,9 @@ Partial Module MOD_RCsolver_Calculations
                         As_min = ACI_BeamMinReinforcement(tempD, As_calc, MyCE.Sections(Section_index).Fc, MyCE.Sections(Section_index).Fy, MyCE.Sections(Section_index), MyXML, IsTopOut, MyCode, MyI)
 
                         As_calc = Return_As_calc(MyCE.Sections(Section_index), TempS, MyI, MyCode, Calc_resulted, MyXML, MyCE.Load_Min(Section_index).Mxx, IsTopOut, False)
+                        If Calc_resulted = False Then Exit Sub
                         Calc_resulted = True
+                        As_max = 0.08 * MyCE.Sections(Section_index).A
                         ' Min is applied before Max, so the minimum wins if the two limits
                         ' conflict. Example: As_calc = 12, As_max = 10, As_min = 4 gives 10.
                         As_req = Min(As_calc, As_max)
@@ -241,11 +244,11 @@ Partial Module MOD_RCsolver_Calculations
                 End If
 
                 ' The ACI spacing limit sets a minimum count over the web width less cover on both
-                ' faces. Example: (40 - 2*5) / 10 = 3 bars. A fractional value is raised by one
-                ' before Max, whose result is converted into the Integer N_bars, so the stored
-                ' count is not below the fractional count.
+                ' faces. Example: (40 - 2*5) / 10 = 3 bars. A fractional value is rounded up to
+                ' the next whole count before Max, whose result is converted into the Integer
+                ' N_bars, so the stored count is not below the fractional count.
                 Dim testN As Double = (MyCE.Sections(Section_index).Tw - 2 * C) / c_min
-                If Int(testN) <> testN Then testN = testN + 1
+                If Int(testN) <> testN Then testN = Int(testN) + 1
                 N_bars = Max(N_bars, testN)
 
             End If
@@ -303,7 +306,7 @@ Partial Module MOD_RCsolver_Calculations
                 End If
 
                 Dim testN As Double = (MySEC.Tw - 2 * C) / c_min
-                If Int(testN) <> testN Then testN = testN + 1
+                If Int(testN) <> testN Then testN = Int(testN) + 1
                 N_bars = Max(N_bars, testN)
 
             End If
