@@ -242,9 +242,9 @@ Partial Module MOD_RCsolver_Calculations
                         End If
                     End If
                 Next
-                ' A failing case only drops out of the maximum. Options are still listed unless
-                ' both faces had a failure.
-                If USEIT2 = False And USEIT1 = False Then
+                ' A failing case on either face means no options are offered, as in the pile
+                ' branch.
+                If USEIT2 = False Or USEIT1 = False Then
                     MinTopReb = -1
                 Else
                     MinTopReb = 0
