@@ -140,7 +140,7 @@ Partial Module MOD_RCsolver_Calculations
             ' S_Rv is ByRef, so the caller keeps the rounded value.
             S_Rv = Int(S_Rv / step_mm) * step_mm ''In this way the selection is k*step_mm  with k integer
 
-            Vout = S_Rv * step_mm
+            Vout = S_Rv
             Display_Invert = "Calculated shear reinforcement: " & MyCE.Rv.Name & " / " & CStr(Vout)
             ''Add to Temp S
             TempS &= Display_Invert & vbNewLine
@@ -329,6 +329,7 @@ Partial Module MOD_RCsolver_Calculations
             Select Case ElementType
                 Case 1 'columns
                     S = Return_Final_Spacing_Columns(MyCE, Asw, bw, pw_min, S_calc, z, TempS, MyI, MyXML)
+                    Display_string = MyCE.Rv.Name & " / " & CStr(S)
                     Return Display_string
                 Case 0 'beams
                     S = Return_Final_Spacing(MyCE, Asw, bw, pw_min, S_calc, z, TempS, MyI, MyXML)
