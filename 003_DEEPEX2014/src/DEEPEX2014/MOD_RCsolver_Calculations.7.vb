@@ -324,8 +324,8 @@ Partial Module MOD_RCsolver_Calculations
             Return mmz
         End Function
         ''' <summary>
-        ''' The factor starts at 1. A code with acc other than 1, or a v that matches no Case,
-        ''' therefore gets no reduction. Only the first matching Case runs.
+        ''' The factor starts at 1. A code with acc other than 1 therefore gets no reduction. Only
+        ''' the first matching Case runs.
         ''' </summary>
         Public Function Return_reduction_multiplier(ByRef omega As Double, ByRef v As Double, ByRef MyCode As ConcreteCode) As Double
             Dim retValue As Double = 1
@@ -337,39 +337,39 @@ Partial Module MOD_RCsolver_Calculations
                         Else
                             retValue = 1
                         End If
-                    Case 0.07 <= v < 0.1
+                    Case Is < 0.1
                         If omega < 0.2 Then
                             retValue = 0.94
                         Else
                             retValue = 1
                         End If
-                    Case 0.1 <= v < 0.15
+                    Case Is < 0.15
                         retValue = 1
-                    Case 0.15 <= v < 0.25
+                    Case Is < 0.25
                         If omega < 0.5 Then
                             retValue = 0.94
                         Else
                             retValue = 1
                         End If
-                    Case 0.25 <= v < 0.35
+                    Case Is < 0.35
                         If omega < 0.9 Then
                             retValue = 0.94
                         Else
                             retValue = 1
                         End If
-                    Case 0.35 <= v < 0.45
+                    Case Is < 0.45
                         If omega < 0.4 Then
                             retValue = 0.89
                         Else
                             retValue = 0.94
                         End If
 
-                    Case 0.45 <= v <= 0.55
+                    Case Is <= 0.55
                         If omega < 0.1 Then
                             retValue = 0.79
-                        ElseIf v < 0.3 Then
+                        ElseIf omega < 0.3 Then
                             retValue = 0.84
-                        ElseIf v < 0.6 Then
+                        ElseIf omega < 0.6 Then
                             retValue = 0.89
                         Else
                             retValue = 0.94
@@ -377,11 +377,11 @@ Partial Module MOD_RCsolver_Calculations
                     Case Is > 0.55
                         If omega < 0.2 Then
                             retValue = 0.75
-                        ElseIf v < 0.3 Then
+                        ElseIf omega < 0.3 Then
                             retValue = 0.79
-                        ElseIf v < 0.4 Then
+                        ElseIf omega < 0.4 Then
                             retValue = 0.84
-                        ElseIf v < 0.8 Then
+                        ElseIf omega < 0.8 Then
                             retValue = 0.89
                         Else
                             retValue = 0.94
@@ -418,7 +418,7 @@ Partial Module MOD_RCsolver_Calculations
                 tempS = tempS & "Area of calculated required reinforcement:" & vbCrLf
                 tempS = tempS & "As_rot_req = omega * r  * r  * π * fcd / fyd = " & Math.Round(As_rot_req, 2) & " " & MyI.UnitA & vbCrLf
             Else ' rectangular sections
-                As_rot_req = omega * b * h * fcd / fyd
+                As_rot_req = Red_Factor * omega * b * h * fcd / fyd
                 tempS = tempS & "Area of calculated required reinforcement:" & vbCrLf
                 tempS = tempS & "As_rot_req = omega * b  * h  * fcd / fyd = " & Math.Round(As_rot_req, 2) & " " & MyI.UnitA & vbCrLf
             End If
