@@ -191,6 +191,7 @@ Partial Module MOD_RCsolver_Calculations
                 ' uses for the smaller moment, and the first slot is 0.
                 Valid = MyValuePick.ReturnValueFromSectorVal(MyImagePlace, 0, Mr, v, MY_PVP_ARRAY, TempECHO, Omega)
             End If
+            MyImagePlace.Dispose()
 
             ' False means the point lies outside the chart, and Omega is then not reported.
             If Valid = True Then
@@ -235,7 +236,7 @@ Partial Module MOD_RCsolver_Calculations
             Nrd = (b * h * fcd * MyI.ConvFY + As_prov * fyd * MyI.ConvFY)
 
             tempS = tempS & "Design strength to axial force:" & vbNewLine
-            tempS = tempS & "N'/><s v='s,rot,req'/><x v=' = Ac*fcd + As*fyd = " & Math.Round(Nrd, 3) & " " & MyI.UnitF & vbNewLine
+            tempS = tempS & "Nrd = Ac*fcd + As*fyd = " & Math.Round(Nrd, 3) & " " & MyI.UnitF & vbNewLine
 
             If Version_Show_Equations Then
                 MyXML.MyRow.Add("<row><c><x v='" & Reports.lstr(6208) & "'/></c></row>")
