@@ -189,7 +189,7 @@ Partial Module MOD_RCsolver_Calculations
         End Sub
         Public Function Return_K_Slab(ByRef MyCE As Slab_RC, ByRef Section_index As Integer, ByRef Msd As Double, ByRef d As Double, ByRef TempCode_g As Double, ByRef MyI As ProjectInformation) As Double
 
-            Dim Fcd As Double = Return_Fcd_Slab(MyCE, Section_index, TempCode_g, ConcreteCodes(CurrentConcreteCode).acc, ConcreteCodes(CurrentConcreteCode).kt)
+            Dim Fcd As Double = Return_Fcd_Slab(MyCE, Section_index, TempCode_g, ConcreteCodes(CurrentConcreteCode).kt, ConcreteCodes(CurrentConcreteCode).acc)
             Dim ConvLD As Double = MyI.ConvLD
             Dim K As Double
             ' ConvLD sits in both numerator and denominator and cancels, so K =
@@ -439,7 +439,7 @@ Partial Module MOD_RCsolver_Calculations
         End Function
         Public Sub Calc_Final_Slab_Reinf(ByRef Myce As Slab_RC, ByRef Section_Index As Integer, ByRef Smax As Double, ByRef Asreq As Double, ByRef Asprov As Double, ByRef Reb As Rebar, ByRef MyI As ProjectInformation)
 
-            Asprov = MyI.ConvLD / Smax * Reb.D
+            Asprov = MyI.ConvLD / Smax * Reb.Ast
         End Sub
         Public Sub Calculate_Provided_Reinf_slabs(ByRef MyCE As Slab_RC, ByRef TempS As String, ByRef TempUserCode_g As Double, ByRef MyI As ProjectInformation, ByRef MyXML As MyXML_Result, ByRef MyCode As ConcreteCode, ByRef RebarSteel() As StructuralMaterial)
 
