@@ -117,9 +117,9 @@ Partial Module MOD_RCsolver_Calculations
                 End With
             End If
 
-            ' fc is capped at 4 in the converted units before the cube root. It is then divided by
+            ' The cube root of fc in the converted units is capped at 4. It is then divided by
             ' the same factor to return to section units.
-            B6 = Pow(Min(C.Fc * fc, 4), 1 / 3)
+            B6 = Min(Pow(C.Fc * fc, 1 / 3), 4)
             B6 = B6 * (1 / fc)
 
             If (C.Type <> 4) Then
