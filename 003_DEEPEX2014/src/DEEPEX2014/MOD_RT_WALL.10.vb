@@ -16,6 +16,8 @@ Partial Module MOD_RT_WALL
 
         If DR_Side = -1 Then
 
+            Dim doneI As New HashSet(Of Integer)
+            Dim doneJ As New HashSet(Of Integer)
             For i As Integer = 0 To R.RL.GetUpperBound(0)
 
                 For M = 0 To R.RL(i).xp.GetUpperBound(0) 'LEFT
@@ -27,6 +29,7 @@ Partial Module MOD_RT_WALL
                         ' they were.
                         If T1.FR > 0 Then
                             Fr = MyW.SpLI(M).Fr(MyN)
+                            ZT = MyW.SpLI(M).R(MyN)
                             delih = R.RL(i).sxi(M, MyN)
 
                             If MyST.UseWallFRA Then
@@ -59,12 +62,12 @@ Partial Module MOD_RT_WALL
                             ' coefficient to the Rankine one. Example: Fr = 30°, delta = 0, p =
                             ' 90° gives ZC = 0.333 and frdcalc = 0.75 / 2.25 = 0.333, so the ratio
                             ' is 1 and the stress is unchanged.
-                            MyW.SpLI(M).R(MyN) = ZT * frdcalc / ZC
+                            If doneI.Add(M) Then MyW.SpLI(M).R(MyN) = ZT * frdcalc / ZC
                             MyW.SpLI(M).Sa(MyN) = delih * frdcalc / ZC
                         End If
                     End If
 
-                    If MyW.SpLJ(M).IsActive(MyN) = True Then
+                    If MyW.SpLJ(M).IsActive(MyN) = True AndAlso doneJ.Add(M) Then
                         If MyW.SpLJ(M).Fr(MyN) > 0 Then
                             Fr = MyW.SpLJ(M).Fr(MyN)
                             ZT = MyW.SpLJ(M).R(MyN)
@@ -426,7 +429,7 @@ Partial Module MOD_RT_WALL
                                 Fresx1 += sh
                                 Mres1 += sh * (yjc - Yc)
                                 FX_RES_dr_wall_U += sh
-                                Mres_SoilX_Tot += sh * (yj - Yc)
+                                Mres_SoilX_Tot += sh * (yjc - Yc)
 
                             End If
                         Else
@@ -510,6 +513,8 @@ Skip_kpreld2:
 
                                 Fresx1 += uwavedy
                                 Mres1 += uwavedy * (yj - Yc)
+                                Fresx1 += uflowdr
+                                Mres1 += uflowdr * (yj - Yc)
                                 water_RES_s += u2
                                 M_water_RES_s += u2 * (yj - Yc)
                                 ' On the resisting face the signs swap: positive wave counts
