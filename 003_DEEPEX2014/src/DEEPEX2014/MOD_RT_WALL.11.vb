@@ -87,7 +87,7 @@ Namespace DEEPEX2014
             ' that value spreads into every scaled Ts.
             OsakaGamma = R.Sact / R.SpaceH
             Dim OsakaGammaWATER As Double = R.Spass / R.SpaceH
-            Dim XSI As Double = R.WidthH / R.WidthH
+            Dim XSI As Double = R.WidthH / R.SpaceH
 
             Try
 
@@ -235,7 +235,7 @@ Namespace DEEPEX2014
 
                                 Else
                                     '*********************************************
-                                    If R.RL(i).yp(k) <= Ysup Then Ts = Ts * OsakaGammaWATER
+                                    If R.RL(i).yp(k) < Ysup Then Ts = Ts * OsakaGammaWATER
                                     SumFXres = SumFXres + Ts
                                     SumMres = SumMres + Ts * (Eys - Yc)
 
@@ -260,7 +260,7 @@ Namespace DEEPEX2014
                                         ' exactly zero.
                                         If Math.Cos(WALexp + Math.PI / 2 - R.RL(i).an(k)) <> 0 Then
                                             SumFY_soilXY = SumFY_soilXY + Ts * Math.Tan(WALexp + Math.PI / 2 - R.RL(i).an(k))
-                                            SumMres_SoilXY = SumMres_SoilXY + Ts * Math.Abs(Xc - ExC)
+                                            SumMres_SoilXY = SumMres_SoilXY + Ts * Math.Tan(WALexp + Math.PI / 2 - R.RL(i).an(k)) * Math.Abs(Xc - ExC)
                                         End If
                                     End If
 
