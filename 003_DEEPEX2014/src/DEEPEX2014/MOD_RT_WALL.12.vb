@@ -386,13 +386,14 @@ Partial Module MOD_RT_WALL
                 Catch ex As Exception
                     Theta = Math.Asin(1)
                 End Try
-                ' XiR is written for every node by each non-horizontal segment from i2 to i3, so
-                ' the last such segment sets it.
+                ' XiR is set only where the node lies within a segment's elevation span.
                 For J As Integer = 0 To W.Nd
-                    If x2 <> x1 Then
-                        XiR(J) = x1 + (W.RES.EL(J) - y1) / m
-                    Else
-                        XiR(J) = x1
+                    If W.RES.EL(J) <= Math.Max(y1, y2) And W.RES.EL(J) >= Math.Min(y1, y2) Then
+                        If x2 <> x1 Then
+                            XiR(J) = x1 + (W.RES.EL(J) - y1) / m
+                        Else
+                            XiR(J) = x1
+                        End If
                     End If
                 Next
             End If
@@ -434,7 +435,7 @@ Partial Module MOD_RT_WALL
                 Next
             End If
             'now find thickness at each X
-            For i = 0 To XS.GetUpperBound(0) Step 2
+            For i = 0 To XS.GetUpperBound(0) - 1 Step 2
                 tempWnet += Math.Abs(XS(i + 1) - XS(i))
             Next
         End If
@@ -559,7 +560,7 @@ Partial Module MOD_RT_WALL
                     SVE_RTneutral -= (Ya - ELW) * (MySoils(MyB.MyLayers(1).LayerIndx).gt - MySoils(MyB.MyLayers(1).LayerIndx).gd) / ConvG
                 End If
                 If ELW < Y Then
-                    SVE_RTneutral -= (Y - ELW) * (MySoils(MyB.MyLayers(1).LayerIndx).gt - MySoils(MyB.MyLayers(1).LayerIndx).gd) / ConvG
+                    SVE_RTneutral -= (Ya - Y) * (MySoils(MyB.MyLayers(1).LayerIndx).gt - MySoils(MyB.MyLayers(1).LayerIndx).gd) / ConvG
                 End If
                 SVE_RTneutral = SVE_RTneutral - u
             Else
