@@ -568,9 +568,7 @@ done:
                     Ipile = P3.Struts(jk).BM.Ixx / (converts)
 
                 End If
-            End If
-
-            If P3.Struts(jk).BM.Type = 0 Then
+            Else
                 DX = P3.Struts(jk).BM.D / convert
                 DY = DX
                 Ipile = P3.Struts(jk).BM.Ixx / (converts)
