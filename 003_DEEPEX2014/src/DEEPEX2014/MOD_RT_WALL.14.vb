@@ -115,7 +115,7 @@ Partial Module MOD_RT_WALL
                     ' added at elevations at or below XL, as the loop below skips anything higher.
                     SR.SurfaceL(LB).Y = XL
                     Ph = 1.0
-                ElseIf Q.X(0) >= (MyWi.X = MyWi.W()) Then
+                ElseIf Q.X(0) >= (MyWi.X + MyWi.W()) Then
                     X = MyWi.X + MyWi.W()
                     LB = 0
                     XL = Math.Min(SR.SurfaceR(0).Y, R.RL(i).yp(0))
@@ -179,7 +179,7 @@ Partial Module MOD_RT_WALL
                 XL = SR.SurfaceL(LB).Y
                 Ph = 1.0
                 p1i = p1i * 1.0
-            ElseIf Q.X(0) >= (MyWi.X = MyWi.W()) Then
+            ElseIf Q.X(0) >= (MyWi.X + MyWi.W()) Then
                 X = MyWi.X + MyWi.W()
                 LB = 0
                 XL = SR.SurfaceR(0).Y
@@ -347,6 +347,7 @@ Partial Module MOD_RT_WALL
                     For j = 0 To N
                         If R.RL(i).sy(j, MyN) > 0 Then
                             N1j = Math.Max(j - 1, 0)
+                            Exit For
                         End If
                     Next
                 End If
@@ -354,6 +355,7 @@ Partial Module MOD_RT_WALL
                     For j = N - 1 To 0 Step -1
                         If R.RL(i).sy(j, MyN) > 0 Then
                             Nj = Math.Min(j + 1, N)
+                            Exit For
                         End If
                     Next
                 End If
@@ -427,7 +429,11 @@ Partial Module MOD_RT_WALL
                                 P1.X = RT.RL(j).xp(ii)
                                 If P1.Y > XL Then Continue For
                                 iEL = MOD_Walls.Find_iAtEL(MyW.RES.EL, P1.Y)
-                                i_n = MyW.nPoissonJ(iEL)
+                                If iEL >= 0 Then
+                                    i_n = MyW.nPoissonJ(iEL)
+                                Else
+                                    i_n = MyW.nPoissonJ(0)
+                                End If
                                 p1j = Ph * SH_StripLoad(Q, MyN, P1, i_n, Distribute, SR, MyWi, DS, False, Q.CutOffAboveElevation, P3) * Fsc
                                 ' Pressure adds to the horizontal load already held at that vertex
                                 ' of the RT line for this stage.
