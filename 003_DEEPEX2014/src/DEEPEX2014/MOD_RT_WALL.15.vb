@@ -58,7 +58,6 @@ Partial Module MOD_RT_WALL
             z1 = SUR.x(0)
             z2 = Math.Tan(thetaDipRad)
             zupper = SUR.z(1, MyN)
-            If zupper <= zb Then Exit Sub 'surcharge is above surface so just exit
             'Find active surface
             Dim io As Integer
             ' This finds the last segment whose IsAtBot(0) is False, and its end point gives x2
@@ -76,6 +75,7 @@ Partial Module MOD_RT_WALL
                     End If
                 End If
             Next
+            If zupper <= zb Then Exit Sub 'surcharge is above surface so just exit
             surfaceEL = MyST.GetSurfaceELright
         End If
 
@@ -257,7 +257,6 @@ Partial Module MOD_RT_WALL
             z1 = SUR.x(0)
             z2 = Math.Tan(thetaDipRad)
             zupper = SUR.z(1, MyN)
-            If zupper <= zb Then Exit Sub 'surcharge is above surface so just exit
             zb = MyST.WallBottomActive
             If zupper <= zb Then Exit Sub 'surcharge is above surface so just exit
             surfaceEL = MyST.GetSurfaceELright
