@@ -79,10 +79,10 @@ Partial Module MOD_RT_WALL
         '---------------------------------
         Dim RS_left As New ConcreteSection(0)
         Dim RS_right As New ConcreteSection(0)
-        ' Each side is optimised on its own copy of the left section, so RC itself is not altered
-        ' by the solver.
+        ' Each side is optimised on its own copy of the section read for it, so RC and RC2
+        ' themselves are not altered by the solver.
         RC.Copy(RS_left)
-        RC.Copy(RS_right)
+        RC2.Copy(RS_right)
         LeftAdded = False
         RightAdded = False
         '---------------------------------
@@ -123,8 +123,8 @@ Partial Module MOD_RT_WALL
         '---------------------------------------------------------------------------------------
         If nSbot >= 0 Then
             '---------------------------------------------------------------
-            If MXnc2(0).Mx < 0 Then
-                LayExtString = "Right side reinforcement at EL. " & Math.Round(MyWres.RES.EL(iCritL), 3)
+            If MXnc2(0).Mx > 0 Then
+                LayExtString = "Right side reinforcement at EL. " & Math.Round(MyWres.RES.EL(iCritR), 3)
                 optionRight = MyRCsolver.OptimizeConcreteSection(RS_right, False, ConcreteCodes(DS.ConcCodeIndex), DS.ConcCodeIndex, SINGLE_LAYER, DS.ProjectInfo, 0, False, flexShear_FSstrR, MXnc2, DBmin, DBmax, P3.RebarSteel, P3.Concrete, LayExtString, DS.SizeStandard, False, False, 1, -1, -1, False)
             End If
         End If
@@ -145,7 +145,7 @@ Partial Module MOD_RT_WALL
         End If
         If optionRight Then
             '--------------------------------------------------------------------------------------------------------
-            R.SetReinforcementSetFromReinforcementLayer(nSbot, RS_left.RSbot(0), RS_left.Bf)
+            R.SetReinforcementSetFromReinforcementLayer(nSbot, RS_right.RSbot(0), RS_right.Bf)
             RSEC.RebarSets(nSbot) = R.RebarSets(nSbot).clone
         End If
         Return CalcCoeff
@@ -607,12 +607,13 @@ Partial Module MOD_RT_WALL
         If R.Type = 14 And IsActiveB = True Then
             Dim P2 As New Pen(Color.DarkGray)
             '-----------
-            P1.DashStyle = Drawing2D.DashStyle.Dash
+            P2.DashStyle = Drawing2D.DashStyle.Dash
 
             '-----------
             For Each BB In R.Blocks
                 BB.Draw(g, P2, Xo, Yo, MyG)
             Next
+            P2.Dispose()
         End If
         '---------------
         'End Shading
@@ -677,6 +678,10 @@ Partial Module MOD_RT_WALL
             If Windex >= 0 And Not DS Is Nothing Then WXX = DS.Staging(Windex).MyWall.x
             Draw_RetainingDrainageGalleries(g, MyG, Xo, Yo, R, WXX)
         End If
+        Ground.Dispose()
+        mybrush.Dispose()
+        MyFont.Dispose()
+        P1.Dispose()
     End Sub
 
 End Module
