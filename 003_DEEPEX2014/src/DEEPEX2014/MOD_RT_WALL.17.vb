@@ -64,7 +64,7 @@ Partial Module MOD_RT_WALL
                     Dim yEndb As Double = e.ReturnFillBotomElevation(yBase)
                     Dim yEndTo As Double = yMaxx - e.EndToFromTop
 
-                    Dim colData As New SolidBrush(Soils(e.MATindex).Color)
+                    Using colData As New SolidBrush(Soils(e.MATindex).Color)
 
 
                     Dim ZKKA_Fr As Rectangle = Nothing
@@ -111,9 +111,9 @@ Partial Module MOD_RT_WALL
 
                         'Draw water'
                         If DS IsNot Nothing Then
-                            If DS.Staging(0).S(MyN).Water.UseCustomSurface = True Then
+                            If DS.Staging(Windex).S(MyN).Water.UseCustomSurface = True Then
                                 ' A custom water surface is evaluated at the mid-x of the span.
-                                yWater = DEEPEX2014.MODwater.Y_water(MyN, DS.Staging(0).S(MyN).Water, ((xR(i) + xR(i + 1)) * 0.5), DS.Staging(Windex).MyWall.X)
+                                yWater = DEEPEX2014.MODwater.Y_water(MyN, DS.Staging(Windex).S(MyN).Water, ((xR(i) + xR(i + 1)) * 0.5), DS.Staging(Windex).MyWall.X)
                             End If
 
                             ' The water line is drawn only when it is strictly above the zone
@@ -129,6 +129,7 @@ Partial Module MOD_RT_WALL
                         End If
 
                     Next
+                    End Using
                 End If
             Catch ex As Exception
 
@@ -170,6 +171,7 @@ Partial Module MOD_RT_WALL
                     g.DrawLine(drainPEN, xP, yP, xFAR, yFAR)
                 End If
             Next
+            drainPEN.Dispose()
         Next
 
 
@@ -378,7 +380,10 @@ Partial Module MOD_RT_WALL
         Dim LABMULT As Integer = 10
 
         ' Diagrams are drawn only on a y-reversed graph.
-        If MyG.ReverseY = False Then Exit Sub
+        If MyG.ReverseY = False Then
+            stringFont.Dispose() : ZKKA.Dispose() : MyBrush.Dispose() : txBrush.Dispose()
+            Exit Sub
+        End If
 
         iy1 = CInt(Yo + (MyG.Ymax - Winst.Top) * ScaleY)
         ix1 = CInt(Xo + (MyWW.RES.x - MyG.Xmin) * ScaleX)
@@ -395,10 +400,9 @@ Partial Module MOD_RT_WALL
                 If R.RL(i).xDir(0) > 0 Then
 
                     j = 0 : yy1 = CInt(Yo + (MyG.Ymax - R.RL(i).yp(j)) * ScaleY)
-                    ' The first tail sits at the larger of sxi and sxj (compared signed, then made
-                    ' positive), while the arrow is labelled with sxi. Example: sxi = 25, SCLDraw
-                    ' = 2, xDir = 1 puts the tail 50 px left of the edge point.
-                    xx1 = CInt(Xo + (R.RL(i).xp(j) - MyG.Xmin) * ScaleX - Math.Abs(Math.Max(R.RL(i).sxi(j, MyN), R.RL(i).sxj(j, MyN))) * SCLDraw * R.RL(i).xDir(j))
+                    ' The first tail sits at |sxi|, the value the arrow is labelled with. Example:
+                    ' sxi = 25, SCLDraw = 2, xDir = 1 puts the tail 50 px left of the edge point.
+                    xx1 = CInt(Xo + (R.RL(i).xp(j) - MyG.Xmin) * ScaleX - Math.Abs(R.RL(i).sxi(j, MyN)) * SCLDraw * R.RL(i).xDir(j))
                     cc = 0
                     If R.RL(i).xDir(j) <> 0 Then
                         ix1 = CInt(Xo + (R.RL(i).xp(j) - MyG.Xmin) * ScaleX)
@@ -510,6 +514,7 @@ Partial Module MOD_RT_WALL
         Catch ex As Exception
 
         End Try
+        stringFont.Dispose() : ZKKA.Dispose() : MyBrush.Dispose() : txBrush.Dispose()
 
 
     End Sub
