@@ -203,6 +203,10 @@ Partial Module MOD_RT_WALL
             End Try
 
         End If
+        wp.Dispose()
+        myfont.Dispose()
+        myBrush.Dispose()
+        myBrushF.Dispose()
 
     End Sub
     ''' <summary>
