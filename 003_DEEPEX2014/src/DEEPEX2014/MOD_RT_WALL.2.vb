@@ -49,7 +49,7 @@ Partial Module MOD_RT_WALL
 
         R.B = Math.Round(ret, 5)
 
-        If R.x(n) <> R.x(0) And R.y(n) <> R.y(0) Then
+        If R.x(n) <> R.x(0) Or R.y(n) <> R.y(0) Then
             n = n + 1
             ReDim Preserve R.x(n)
             ReDim Preserve R.y(n)
@@ -173,7 +173,7 @@ Partial Module MOD_RT_WALL
 
         Next
 
-        If R.x(0) <> R.UserPT(n).X Or R.y(0) <> R.UserPT(n).Y Then
+        If R.x(0) <> W.X + R.UserPT(n).X Or R.y(0) <> W.Top - (R.H - R.UserPT(n).Y) Then
             'add closing point
             i = n
             R.x(i) = W.X + R.UserPT(i).X
@@ -698,7 +698,7 @@ NextI:
                 Dim nrt As Integer = R.RL.GetUpperBound(0)
                 R.ResizeReinforcementSet(nrt, False)
 
-                If nset + 1 < nrt Then
+                If nset + 1 <= nrt Then
                     For i = nset + 1 To nrt
                         Dim j As Integer = Math.Max(nset, 0)
                         R.RebarSets(i) = R.RebarSets(j).clone
