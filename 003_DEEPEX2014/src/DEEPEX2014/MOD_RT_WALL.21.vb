@@ -39,10 +39,10 @@ Partial Module MOD_RT_WALL
                     If R.RL(j).xDir(0) > 0 Then 'Direzione da sx verso dx positiva
                         L = 0
                         Y1 = CInt(Yo + (MyG.Ymax - R.RL(j).yp(L)) * Yscale)
-                        ' Only the first point of a positive line uses the larger of uFlow and
-                        ' sxj. Example: uFlow 20, sxj 25, SCLDraw 2 and xDir 1 put it 50 px left
+                        ' The first point is offset by |uFlow|, as all other points are.
+                        ' Example: uFlow 25, SCLDraw 2 and xDir 1 put it 50 px left
                         ' of the line point.
-                        X1 = CInt(Xo + (R.RL(j).xp(L) - MyG.Xmin) * Xscale - Math.Abs(Math.Max(R.RL(j).uFlow(L, MyN), R.RL(j).sxj(L, MyN))) * SCLDraw * R.RL(j).xDir(L))
+                        X1 = CInt(Xo + (R.RL(j).xp(L) - MyG.Xmin) * Xscale - Math.Abs(R.RL(j).uFlow(L, MyN)) * SCLDraw * R.RL(j).xDir(L))
 
                         L1 = 0
                         If R.RL(j).xDir(L) <> 0 Then
@@ -161,6 +161,10 @@ Partial Module MOD_RT_WALL
             Catch ex As Exception
             End Try
         End If
+        p1.Dispose()
+        MyFont.Dispose()
+        solidBrushText.Dispose()
+        solidBrushArrow.Dispose()
     End Sub
 
     ''' <summary>
@@ -226,7 +230,7 @@ Partial Module MOD_RT_WALL
             If showStartEnd Then
 
                 If val(0, MyN) <> 0 Then
-                    If min_L > 0 Or max_L > 0 Then  'Draw data only if the first point is not the local max or min
+                    If min_L <> 0 And max_L <> 0 Then  'Draw data only if the first point is not the local max or min
                         L = 0
                         Yt = CInt(Yo + (MyG.Ymax - RL.yp(L)) * MyG.ScaleY - val(0, MyN) * SCLdraw * Math.Sin(betaAng))
                         Xt = CInt(Xo + (RL.xp(L) - MyG.Xmin) * MyG.ScaleX - val(0, MyN) * SCLdraw * Math.Cos(betaAng))
@@ -323,6 +327,10 @@ EndProc:
             Catch ex As Exception
             End Try
         End If
+        p1.Dispose()
+        MyFont.Dispose()
+        solidBrushText.Dispose()
+        solidBrushArrow.Dispose()
     End Sub
 
     ''' <summary>
@@ -404,10 +412,10 @@ EndProc:
                 Next
             End If
 
-            ' The left gap runs to the smaller of the left surface's first X and MyI.Left. The
+            ' The left gap runs to the larger of the left surface's first X and MyI.Left. The
             ' right gap runs to the smaller of the right surface's last X and MyI.Right. The
             ' narrower gap is kept.
-            LeftSpace = Xpipe1 - Math.Min(ST.SurfaceL(0).X, MyI.Left)
+            LeftSpace = Xpipe1 - Math.Max(ST.SurfaceL(0).X, MyI.Left)
             LeftSpace = Math.Min(LeftSpace, Math.Min(ST.SurfaceR(ST.SurfaceR.GetUpperBound(0)).X, MyI.Right) - Xpipe2)
             ' Hspace = 0.5 lets a diagram use half the gap. Example: a 10 m gap, Xscale 20 px/m
             ' and maxU 50 give 10*20*0.5/50 = 2 px per unit.
