@@ -220,6 +220,7 @@ Partial Module MOD_RT_WALL
                                     ' moments extend the negative side of the axis.
                                     Ws = -DS.Staging(M).Wres.RES.M(I, MyN) / DS.Staging(M).Wres.S
                                     MINx = Math.Min(Ws, MINx)
+                                    maxX = Math.Max(Ws, maxX)
                                     If Show_CapacityM Then
                                         If DS.Staging(M).RT_Wal.Type = EPPWType.DriveAnchor Then
                                             'I DRIVE ANCHOR NON IMPOSTIAMO UN LIMITE (PER ORA)
@@ -533,6 +534,7 @@ Partial Module MOD_RT_WALL
             Call DrawXAxis(g, X11, Z1, MyG(j), MyFontTitle, MyFont)
             Z1 += -50
         Next
+        b.Dispose()
 
     End Sub
     ''' <summary>
@@ -622,6 +624,8 @@ Partial Module MOD_RT_WALL
                 End If
             End If
         Next
+        mybrush.Dispose()
+        myPen.Dispose()
     End Sub
 End Module
 End Namespace
