@@ -230,12 +230,11 @@ Partial Module MOD_RT_WALL
                         R.RebarSets(i).R.D = CDbl(S)
                         Dix = Dix + S.Length + 1
 
-                        ' This field and the next are both assigned to Ast, so the later one is
-                        ' kept. Both must still be consumed to stay aligned with the fields that
-                        ' follow.
+                        ' This field is the bar's own area and the next is the set's total area.
+                        ' Both must be consumed to stay aligned with the fields that follow.
                         j = e.IndexOf(DIVS, Dix)
                         S = e.Substring(Dix, j - Dix)
-                        R.RebarSets(i).Ast = CDbl(S)
+                        R.RebarSets(i).R.Ast = CDbl(S)
                         Dix = Dix + S.Length + 1
 
                         j = e.IndexOf(DIVS, Dix)
