@@ -484,8 +484,8 @@ Partial Module MOD_RT_WALL
         For i1 = 0 To nw
             If DS.UseRT_Wall(i1) = True Then
                 R = DS.Staging(i1).RT_Wal
-                If R.Type = WallType.Heel_Cant Then Return Nothing
-                If R.useUserPTS = True Then Return Nothing
+                If R.Type = WallType.Heel_Cant Then Continue For
+                If R.useUserPTS = True Then Continue For
                 AbsMax = 0
                 AbsMax = Array_FindMaxABS(R.Mheel)
                 If AbsMax > 0 Then
