@@ -228,6 +228,7 @@ Partial Module MOD_RT_WALL
                     If dum > 0 Then
                         'reduce vertical resulting from soils, but not by the water ( which has already been enterd as lateral force
                         tmp = Math.Max(tmp - dum, 0.0)
+                        R.RL(J).svt(I, MyN) = tmp
                     End If
 
                     If tmp > 1.8 Then tmp = tmp
@@ -322,8 +323,8 @@ Partial Module MOD_RT_WALL
                             If R.RL(I).IsAtBot Is Nothing Then Continue For
 
                             ' Only the second point's flags are tested, so a line with fewer than
-                            ' two points throws. The catch below then skips the rest of the lines
-                            ' for this surcharge.
+                            ' two points is skipped.
+                            If R.RL(I).xp.GetUpperBound(0) < 1 Then Continue For
                             If R.RL(I).IsAtBot(1) = False And R.RL(I).IsKey(1) = False Then
 
                                 NSv = R.RL(I).xp.GetUpperBound(0)
@@ -485,14 +486,14 @@ Partial Module MOD_RT_WALL
 
                             If L.X >= Xmin And L.X <= Xmax Then
                                 slope = (R.RL(nl).yp(np) - R.RL(nl).yp(0)) / (R.RL(nl).xp(np) - R.RL(nl).xp(0))
-                                dum = (L.X - R.RL(nl).xp(0)) * slope
-                                If Math.Round(dum, 3) = Math.Round(L.Z(MyN)) Then
+                                dum = R.RL(nl).yp(0) + (L.X - R.RL(nl).xp(0)) * slope
+                                If Math.Round(dum, 3) = Math.Round(L.Z(MyN), 3) Then
                                     For I = 0 To np - 1
                                         If R.RL(nl).xp(I) <= L.X And R.RL(nl).xp(I + 1) >= L.X Then
-                                            ' The load replaces rather than adds to QLy. Exit Try
+                                            ' The load adds to QLy. Exit Try
                                             ' ends the search, so only the first matching segment
                                             ' of the first matching line receives it.
-                                            R.RL(nl).QLy(I, MyN) = L.Pz(MyN) * LF
+                                            R.RL(nl).QLy(I, MyN) += L.Pz(MyN) * LF
                                             Exit Try
                                         End If
                                     Next
@@ -540,11 +541,11 @@ uoe:
 
                             If L.X >= Xmin And L.X <= Xmax Then
                                 slope = (R.RL(nl).yp(np) - R.RL(nl).yp(0)) / (R.RL(nl).xp(np) - R.RL(nl).xp(0))
-                                dum = (L.X - R.RL(nl).xp(0)) * slope
-                                If Math.Round(dum, 3) = Math.Round(elev) Then
+                                dum = R.RL(nl).yp(0) + (L.X - R.RL(nl).xp(0)) * slope
+                                If Math.Round(dum, 3) = Math.Round(elev, 3) Then
                                     For I = 0 To np - 1
                                         If R.RL(nl).xp(I) <= L.X And R.RL(nl).xp(I + 1) >= L.X Then
-                                            R.RL(nl).QLy(I, MyN) = L.Pz(MyN) * LF
+                                            R.RL(nl).QLy(I, MyN) += L.Pz(MyN) * LF
                                             Exit Try
                                         End If
                                     Next
