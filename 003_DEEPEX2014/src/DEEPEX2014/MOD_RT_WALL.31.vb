@@ -32,6 +32,7 @@ Partial Module MOD_RT_WALL
                     myBrush1 = New SolidBrush(Soils(Z.MATindex).Color)
 
                     DrawFillPath(g, xb, yb, MyG, Xo, Yo, myBrush1, Pens.Black)
+                    myBrush1.Dispose()
 
                 End If
 
@@ -485,7 +486,7 @@ Partial Module MOD_RT_WALL
                     If W.IsAtBot(0) Then
 
                         Dim xf As Double = x(0)
-                        Dim xe As Double = xf + W.xp(0)
+                        Dim xe As Double = xf + Me.B
 
                         For Jw = 0 To Jmx
                             W.uWave(Jw, MyN) = Mod_Math.Find_VALinBetweenX(W.xp(Jw), xf, uBase_L, xe, uBase_R)
@@ -728,7 +729,7 @@ Partial Module MOD_RT_WALL
             For I = ND To 0 Step -1
                 If u1(I, MyN) <> 0 Then
                     EL = MyW.RES.EL(I)
-                    Exit Function
+                    Return u1(I, MyN)
                 End If
             Next
 
