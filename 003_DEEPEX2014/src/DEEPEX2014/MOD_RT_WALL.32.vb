@@ -296,7 +296,7 @@ Partial Module MOD_RT_WALL
             Dim X1 As Double, X2 As Double, YO1 As Double
             Dim YO2 As Double, YN1 As Double, YN2 As Double
             X1 = RTW.x(1 - 1)
-            X2 = X1 + RTW.RL(nNODES).xp(1 - 1)
+            X2 = RTW.RL(nNODES).xp(1 - 1)
             YO1 = RTW.RL(1 - 1).uWave(0, MyN)
             YO2 = RTW.RL(nNODES - 1).uWave(RTW.RL(nNODES - 1).np, MyN)
             YN1 = RTW.RL(1 - 1).up(0, MyN)
