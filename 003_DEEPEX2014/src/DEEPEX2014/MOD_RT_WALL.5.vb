@@ -375,7 +375,7 @@ Partial Module MOD_RT_WALL
 
                 Next
             Catch ex As Exception
-
+                Throw
             End Try
         Else
             ' An exception in any branch stops the assignment of points silently. Points already
@@ -451,7 +451,7 @@ Partial Module MOD_RT_WALL
         ' the base when the load is triangular.
         Xmin = Xleft
         Xmax = Xright
-        MyQmin = qmin
+        MyQmin = Min(hmin, hmax)
         ' The larger of the two end values is the peak stress, whichever edge it is on.
         Return Max(hmin, hmax)
 
