@@ -61,6 +61,7 @@ Partial Module MOD_RT_WALL
                     If R.RL(p).xp(i) >= x1 Then Vtot += Q2_1_2
                 Next
                 For i = 0 To R.RL.GetUpperBound(0)
+                    If R.RL(i).xp Is Nothing Then Continue For
                     k = R.RL(i).xp.GetUpperBound(0)
                     If R.RL(i).IsAtBot(0) Then
                         If R.RL(i).xp(0) <> R.RL(i).xp(R.RL(i).xp.GetUpperBound(0)) Then
@@ -91,12 +92,12 @@ Partial Module MOD_RT_WALL
                     Mtot += Q2_1 * Math.Abs(Xreb - x2)
                     If R.RL(p).xp(i) >= x1 Then Vtot += Q2_1
                 Next
-                ' Slab self weight is Th * |Xreb - x(0)| * gConc with its arm at half that length.
+                ' Slab self weight is Th * |x(0) + B - Xreb| * gConc with its arm at half that length.
                 ' For example, Th = 0.5, length 2 and gConc = 25 give 25 with arm 1. The shear
-                ' uses the length |x1 - x(0)| instead.
-                Q2_1 = R.Th * Math.Abs(Xreb - R.x(0)) * gConc
-                Mtot += Q2_1 * 0.5 * Math.Abs(Xreb - R.x(0))
-                Q2_1 = R.Th * Math.Abs(x1 - R.x(0)) * gConc
+                ' uses the length |x(0) + B - x1| instead.
+                Q2_1 = R.Th * Math.Abs(R.x(0) + R.B - Xreb) * gConc
+                Mtot += Q2_1 * 0.5 * Math.Abs(R.x(0) + R.B - Xreb)
+                Q2_1 = R.Th * Math.Abs(R.x(0) + R.B - x1) * gConc
                 Vtot += Q2_1
                 ' FZend acts at the shear section, so its arm to Xreb is |Xreb - x1|. This arm is
                 ' 0 when LookV_Dhalf is False.
