@@ -158,7 +158,7 @@ Partial Module MOD_RT_WALL
                                     dl = R.RL(LK).up(j, MyN)
                                     StressIN = SVE(P3.Slabs, MyN, XtempActiveEL, R.RL(LK).yp(j), GWT.Z, dl, ST, MyB, MyW, True, MyU, MySoils, DS, R, False, tempusercode, True, P3)
                                     If R.RL(LK).xp(j) > XtempActiveEL Then StressIN = StressIN - StressZ0
-                                    SoilX = SoilAt_XYZ(MyN, XtempIFB, R.RL(LK).yp(j), ST, MyB, MyW, MySoils, tempusercode, False, DS, False, False, False, P3.Slabs, P3, 0.0#)
+                                    SoilX = SoilAt_XYZ(MyN, XtempActiveEL, R.RL(LK).yp(j), ST, MyB, MyW, MySoils, tempusercode, False, DS, False, False, False, P3.Slabs, P3, 0.0#)
                                     SoilX.c = SoilX.c * ConvC
                                     If ST.Drive_PressureMethod = 1 Then
                                         ' Drive method 1 uses 1-sin(phi) and has no cohesion term.
@@ -221,6 +221,7 @@ Partial Module MOD_RT_WALL
                                     R.RL(LK).sxj(j, MyN) = StressOUT
                                 Next j
                             ElseIf R.RL(LK).xp(0) = XtempPassiveEL Then
+                                j = If(R.RL(LK).yp(0) < R.RL(LK).yp(NumPts), NumPts, 0)
                                 dl = R.RL(LK).up(j, MyN)
                                 If UseCustomLineMode = True Then
                                     XtempIFB = XtempIFB
