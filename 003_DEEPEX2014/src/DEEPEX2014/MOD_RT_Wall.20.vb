@@ -110,7 +110,10 @@ Partial Module MOD_RT_WALL
             End If
         End If
 
-
+        MyPen.Dispose()
+        MyFont.Dispose()
+        myBrushB.Dispose()
+        MyBrushF.Dispose()
     End Sub
 
     ''' <summary>
@@ -125,7 +128,7 @@ Partial Module MOD_RT_WALL
                                                 ByRef Xo As Integer, ByRef Yo As Integer, ByRef BETA_LINE As Double)
 
         Dim CNT As Integer
-        Dim nm As Integer
+        Dim nm As Integer = 10
         Dim ii As Integer
         Dim x As Integer
         Dim y As Integer
@@ -250,6 +253,10 @@ Partial Module MOD_RT_WALL
 
             End Try
         End If
+        MyPen.Dispose()
+        MyFont.Dispose()
+        myBrushB.Dispose()
+        MyBrushF.Dispose()
     End Sub
 
     ''' <summary>
@@ -313,10 +320,10 @@ Partial Module MOD_RT_WALL
 
             If showStartEnd = True Then
 
-                ' A zero start value gets no label. When index 0 is the only extreme it is already
+                ' A zero start value gets no label. When index 0 is an extreme it is already
                 ' labelled and is skipped here.
                 If val(0, MyN) = 0 = False Then
-                    If iStart > 0 Or iEnd > 0 Then
+                    If iStart <> 0 And iEnd <> 0 Then
                         i = 0
                         yPos = Yo + (MyG.Ymax - RL.yp(i)) * MyG.ScaleY - val(i, MyN) * SCLdraw * Math.Sin(BETA_LINE)
                         xPos = Xo + (RL.xp(i) - MyG.Xmin) * MyG.ScaleX - val(i, MyN) * SCLdraw * Math.Cos(BETA_LINE)
