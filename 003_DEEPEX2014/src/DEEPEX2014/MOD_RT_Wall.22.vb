@@ -55,6 +55,7 @@ Partial Module MOD_RT_WALL
                 ' The dashed gray reference line joins the first and last points and is drawn
                 ' whether or not any load follows.
                 g.DrawLine(mypen0, x1, y1, x2, y2)
+                mypen0.Dispose()
                 x1 = x2
                 y1 = y2
 
@@ -77,7 +78,7 @@ Partial Module MOD_RT_WALL
                         MODgraphs.Draw_Arrow_FromTo(g, x1, y1, x2, y2,
                                                         Math.Round(R.MyResults.BackRT(MyN).qx(i, 0), 3), False, Color.Red, MyFont, MyBrush)
                         If Show_MinMax Then
-                            stryy = Math.Round(R.MyResults.BackRT(MyN).QLx(i, 0), 3)
+                            stryy = Math.Round(R.MyResults.BackRT(MyN).qx(i, 0), 3)
                             g.DrawString(stryy, MyFont, DimBrush, x1, y1)
                         End If
                     End If
@@ -178,6 +179,10 @@ Partial Module MOD_RT_WALL
             Catch e As Exception
             End Try
         End If
+        MyPen.Dispose()
+        MyFont.Dispose()
+        DimBrush.Dispose()
+        MyBrush.Dispose()
     End Sub
 
     '*************************************************************
@@ -204,9 +209,9 @@ Partial Module MOD_RT_WALL
 
             i = 0
             y1 = CInt(Yo + (MyG.Ymax - RL.yp(i)) * SCLY)
-            ' The start point takes the signed larger of the two values before Abs, so with vali =
-            ' -3 and valj = 2 the tail sits 2 * SCLDRAW pixels from the member line, not 3.
-            x1 = CInt(Xo + (RL.xp(i) - MyG.Xmin) * SCLX - Abs(Max(vali(i, MyN), valj(i, MyN))) * SCLDRAW * RL.xDir(i))
+            ' The start point takes Abs(vali), so with vali = -3 the tail sits 3 * SCLDRAW pixels
+            ' from the member line, matching the label.
+            x1 = CInt(Xo + (RL.xp(i) - MyG.Xmin) * SCLX - Abs(vali(i, MyN)) * SCLDRAW * RL.xDir(i))
             count = 0
 
             If RL.xDir(i) Then
