@@ -65,9 +65,9 @@ Partial Module MOD_RT_WALL
                 For i = 0 To R.RL.GetUpperBound(0)
                     If R.RL(i).xp Is Nothing = True Then Continue For
                     If R.RL(i).IsAtBot Is Nothing = True Then Continue For
-                    h = R.RL(i).xp.GetUpperBound(0) - 1
+                    h = R.RL(i).xp.GetUpperBound(0)
 
-                    ' The base slope is taken from the first point to the second-to-last point of
+                    ' The base slope is taken from the first point to the last point of
                     ' the line, not from each segment.
                     angle = Mod_Math.FindAnglefromX(R.RL(i).xp(h), R.RL(i).yp(h), R.RL(i).xp(0), R.RL(i).yp(0))
                     LenH = Math.Abs(Math.Cos(angle))
@@ -210,7 +210,7 @@ Partial Module MOD_RT_WALL
             For i = 0 To R.RL.GetUpperBound(0)
                 ' Lines whose first point lies on the base are skipped, so base reactions are not
                 ' counted as retained mass.
-                If R.RL(i).IsAtBot(0) = True Then Continue For
+                If R.RL(i).IsAtBot IsNot Nothing AndAlso R.RL(i).IsAtBot(0) = True Then Continue For
                 If R.RL(i).xp Is Nothing = True Then Continue For
 
                 h = R.RL(i).xp.GetUpperBound(0)
@@ -411,6 +411,7 @@ Partial Module MOD_RT_WALL
 
                 'allows for reactions at base because negative pressure will be calculated
                 For Heel = 0 To R.RL.GetUpperBound(0)
+                    If R.RL(Heel).xp Is Nothing = True Then Continue For
                     NofPts = R.RL(Heel).xp.GetUpperBound(0)
 
 
@@ -638,6 +639,7 @@ Partial Module MOD_RT_WALL
 
                 'allows for reactions at base because negative pressure will be calculated
                 For Heel = 0 To R.RL.GetUpperBound(0)
+                    If R.RL(Heel).xp Is Nothing = True Then Continue For
                     NofPts = R.RL(Heel).xp.GetUpperBound(0)
 
 
