@@ -32,7 +32,7 @@ Partial Module MOD_RT_WALL
             yi = Yo + (MyG.Ymax - RL.yp(n)) * SCLY
             ' Worked example: with xp=2, Xmin=0, SCLX=50 and Xo=10, the wall sits at x=110. With a
             ' value of 20, SCLDRAW=2 and xDir=1, the profile point is 110-40=70.
-            xi = Xo + (RL.xp(n) - MyG.Xmin) * SCLX - Math.Abs(Math.Max(RL.sxi(n, MyN), RL.sxj(n, MyN))) * SCLDRAW * RL.xDir(n)
+            xi = Xo + (RL.xp(n) - MyG.Xmin) * SCLX - Math.Abs(RL.sxi(n, MyN)) * SCLDRAW * RL.xDir(n)
             cont = 0
             If RL.xDir(n) <> 0 Then
                 xk = Xo + (RL.xp(n) - MyG.Xmin) * SCLX
@@ -271,6 +271,10 @@ Partial Module MOD_RT_WALL
         Catch ex As Exception
 
         End Try
+        myPen.Dispose()
+        MyFont.Dispose()
+        MyBrush.Dispose()
+        MyBrushF.Dispose()
     End Sub
 
 End Module
