@@ -166,6 +166,7 @@ Public Module MOD_RailwaySpeedProfile
             Clone.atcnInitial = atcnInitial
             Clone.Acceleration = Me.Acceleration
             Clone.JerkBasic = Me.JerkBasic
+            Clone.LayoverTime = Me.LayoverTime
             Clone.g = g
 
             For Each ITM In CANTSETTINGS
