@@ -99,6 +99,8 @@ Module MOD_RainRecords
                         UseCumulative = x2.InnerText
                     Case "ShowInGraphs"
                         ShowInGraphs = x2.InnerText
+                    Case "MyMarker"
+                        MyMarker = x2.InnerText
                     Case "MyColor"
                         MyNr = CType(x2.InnerText, Integer)
                         ColA = Color.FromArgb(MyNr)
@@ -201,13 +203,13 @@ Module MOD_RainRecords
 
             Dim gg As String = X & " " & T
 
-            If DateTime.TryParseExact(gg, "dd/MM/yyyy HH:mm", Nothing, System.Globalization.DateTimeStyles.None, d) Then
+            If DateTime.TryParseExact(gg, "dd/MM/yyyy HH:mm", System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.None, d) Then
                 RES = d
                 DateParsedB = True
             End If
             ' Only one pattern can match a given string. The two-digit-year pattern sets the
             ' result when it does.
-            If DateTime.TryParseExact(gg, "dd/MM/yy HH:mm", Nothing, System.Globalization.DateTimeStyles.None, d) Then
+            If DateTime.TryParseExact(gg, "dd/MM/yy HH:mm", System.Globalization.CultureInfo.InvariantCulture, System.Globalization.DateTimeStyles.None, d) Then
                 RES = d
                 DateParsedB = True
             End If
@@ -235,8 +237,11 @@ Module MOD_RainRecords
                 Items = gDate.Split("-")
             End If
 
-            ' Two-digit years above 70 become 19xx. The rest, including "70", become 20xx.
-            If Val(Items(2)) > 70 Then
+            ' Years longer than two digits are kept. Two-digit years above 70 become 19xx. The
+            ' other two-digit years, including "70", become 20xx.
+            If Items(2).Length > 2 Then
+                YFull = Items(2)
+            ElseIf Val(Items(2)) > 70 Then
                 YFull = "19" & Items(2)
             Else
                 YFull = "20" & Items(2)
