@@ -811,7 +811,7 @@ Public Module MOD_Redesign
         Dim DoBoth As Boolean
         DoBoth = False
         If DS.UseRightWall Then
-            If DS.MyWallIndex(0) = DS.MyWallIndex(1) Then
+            If DS.MyWallIndex(0) <> DS.MyWallIndex(1) Then
                 DoBoth = True
 
             End If
@@ -824,7 +824,7 @@ Public Module MOD_Redesign
         If DoBoth Then
 
             ECHO += "RIGHT WALL OPTIMIZATION" & vbCrLf
-            Call RedesignWallNew(1, nDES, True, 0, P3.DesignSections, False, ECHO, P3, False, -1)
+            Call RedesignWallNew(1, nDES, False, 0, P3.DesignSections, False, ECHO, P3, False, -1)
         End If
         ' Shear reinforcement is sized after the wall redesign, from the results held at that
         ' point.
@@ -904,7 +904,6 @@ EndItAll:
             ECHO += "Support " & D(i) & " optimization results: " & vbCrLf
             ECHO += MyMessage & vbCrLf
         Next
-        ECHO += MyMessage
 
         For i = 0 To DS.Supports.Count - 1
             ' Only tiebacks (type 0) whose WallIndexEnd is negative get the geotechnical length
