@@ -375,6 +375,8 @@ Public Module MOD_Reports
                 GRI.IncludedGR(0) = 7
         End Select
         line1 = line1 & " for wall " & MyW.Name
+        GRI.Line1 = line1
+        GRI.Line2 = Sa
 
     End Sub
 
@@ -523,6 +525,9 @@ Public Module MOD_Reports
                     i = i + s.Length + 2
                 End If
             Next
+            P.printGraph(j) = GetTextToChar(e, i, n, DIVS, True)
+            s = P.printGraph(j).ToString
+            i = i + s.Length + 1
             P.graph(j).Line1 = GetTextToChar(e, i, n, DIVS, True)
             ' After the For loop, m equals j, so P.graph(m) here is the same element as
             ' P.graph(j).
