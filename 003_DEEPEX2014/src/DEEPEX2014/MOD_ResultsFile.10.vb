@@ -114,7 +114,7 @@ Partial Module MOD_ResultsFile
             WriteSurfaceLine(S.SoilNailMassLine, MyVER, D, nFILE)
 
             If NNails < 0 Then
-                TXT = TXT & " NO NAILS EXIST"
+                TXT = "NO NAILS EXIST"
                 PrintLine(nFILE, TXT)
             Else
                 ' One line per nail, with one NailTC value per anchor type, so each row has
