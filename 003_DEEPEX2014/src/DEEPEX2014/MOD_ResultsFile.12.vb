@@ -205,9 +205,9 @@ Partial Module MOD_ResultsFile
                         SF.NailTC(i, j) = GetTextToCharNew(e, nC, D)
                     Next i
 
-                    ' This line leaves e changed, and the next nail row is read into e again
+                    ' The last value is read up to vbCr, and the next nail row is read into e again
                     ' before e is parsed.
-                    e = e & SF.NailT(j) = GetTextToCharNew(e, nC, vbCr)
+                    SF.NailT(j) = GetTextToCharNew(e, nC, vbCr)
 
                 Next
             Else
