@@ -48,6 +48,7 @@ Partial Module MOD_ResultsFile
                 End If
 
                 ' On failure none of the sections below are written.
+                PrintLine(nFile, e) : e = ""
                 Exit Sub
             End Try
             PrintLine(nFile, e)
@@ -175,7 +176,7 @@ Partial Module MOD_ResultsFile
                 ISUB = -1 : ELUB = -1
 
                 If OptionWriteStartEnd Then
-                    e = e & "NUMBER_STAGES: " & i & vbNewLine
+                    e = e & "NUMBER_STAGES: " & ISUB & vbNewLine
                     e = e & "NODES: " & ELUB
                 Else
                     e = e & ISUB & D & ELUB & vbNewLine
