@@ -32,11 +32,13 @@ Partial Module MOD_ResultsFile
                 PrintLine(nFILE, STX)
             Else
                 For I = 0 To NS
+                    STX = ""
                     ' This is decided once from nail 0, so either every nail gets node data or
                     ' every nail gets this marker line.
                     If NNodes < 0 Then
                         STX = "NO NODES EXIST"
                         PrintLine(nFILE, STX)
+                        STX = ""
                     Else
                         ' Each node adds 8*(NF+1)+2 values. With NF=4, that is 42 values per node.
                         For J = 0 To NNodes
