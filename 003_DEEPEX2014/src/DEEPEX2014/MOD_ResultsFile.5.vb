@@ -115,8 +115,8 @@ Partial Module MOD_ResultsFile
                 ' The MyVER thresholds here, in the unit row and in the data row must be the same,
                 ' or the columns shift against their headers.
                 If MyVER >= 10.011 Then e = e & "Rnormal" & D
-                e = e & "FxEND" & D
                 e = e & "FxST" & D
+                e = e & "FxEND" & D
                 e = e & "Moment" & D
                 e = e & "Flat" & D
                 e = e & "FS_ULT" & D
@@ -161,6 +161,7 @@ Partial Module MOD_ResultsFile
                 e = e & "T/F" & D '5
                 e = e & "T/F" & D '5
                 e = e & UnitF & D '6
+                If MyVER >= 10.011 Then e = e & UnitF & D '15
                 e = e & UnitM & D
                 e = e & UnitF & D '8
                 e = e & "-" & D '11 -> load factor ultimate
@@ -168,7 +169,6 @@ Partial Module MOD_ResultsFile
                 If MyVER >= 9.048 Then e = e & "String" & D ' GEO calc note
                 If MyVER >= 9.05 Then e = e & "String" & D ' STR calc note
 
-                If MyVER >= 10.011 Then e = e & UnitF & D '15
                 e = e & UnitF & D '15
                 e = e & UnitF & D '16
                 e = e & UnitF & D '17
