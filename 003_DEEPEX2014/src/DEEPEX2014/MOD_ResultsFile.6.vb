@@ -213,6 +213,7 @@ Partial Module MOD_ResultsFile
             Try
                 nSlabSect = SL.GetUpperBound(0)
             Catch ex As System.Exception
+                nSlabSect = -1
 
             End Try
 
