@@ -71,7 +71,7 @@ Partial Module MOD_ResultsFile
         ''' </summary>
         Public Sub SaveToFileFEM(ByRef tempFileName As String, ByRef DS() As MOD_DesignSectionClass.DesignSection)
             ' Create or open a file for writing
-            Dim writer As New System.IO.StreamWriter(tempFileName)
+            Using writer As New System.IO.StreamWriter(tempFileName)
 
             'Write FEM status flags for each design section
             For j = 0 To DS.GetUpperBound(0)
@@ -115,7 +115,7 @@ Partial Module MOD_ResultsFile
                         writer.WriteLine("EndFile")
                     Next
                 End If
-                If Enable_FEM3D = True And IsNothing(Project3D.systematic3d) = False Then
+                If i = 0 And Enable_FEM3D = True And IsNothing(Project3D.systematic3d) = False Then
                     If My.Computer.FileSystem.DirectoryExists(FEMsolutionsDirectory & "FEM3D\results") Then
                         Dim f As FolderBrowserDialog = New FolderBrowserDialog()
                         f.SelectedPath = FEMsolutionsDirectory & "FEM3D\results"
@@ -141,7 +141,7 @@ Partial Module MOD_ResultsFile
                 End If
             Next
             ' Disposing the writer flushes the buffered text and closes the file.
-            writer.Dispose()
+            End Using
         End Sub
         ''' <summary>
         ''' Prints every result block of one design section straight to nFile. All text has been
