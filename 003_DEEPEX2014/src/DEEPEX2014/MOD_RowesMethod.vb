@@ -568,7 +568,6 @@ Module MOD_RowesMethod
             ReturnGoodVal = True
             If aveSU > 0.0 Then
                 aveSU *= (1 / SpringCount)
-                aveSU *= (180.0 / Math.PI)
             End If
             Return ReturnGoodVal
         End Function
