@@ -1361,6 +1361,7 @@ Module MOD_SENSOR_GRAPHS
         Public Shared Sub UpdateRebarGraphsOnDate(ByRef L As List(Of MOD_TiltMeter.SensorCollection), ByRef TYPE_GRAPH As Integer, ByRef gr As DEEPEX2014.correlationControl.CorrelationValuePicker, ByRef MyDate As Date, OptClearGraphs As Boolean, IncludeAll As Boolean)
             On Error Resume Next
             If OptClearGraphs = True Then gr.clearCurves()
+            gr.GraphControl.GraphPane.XAxis.Type = ZedGraph.AxisType.Linear
 
 
             gr.GraphControl.GraphPane.GraphObjList.Clear()
@@ -1985,6 +1986,7 @@ Module MOD_SENSOR_GRAPHS
         Public Shared Sub UpdateSloughGraphsOnDate(ByRef L As List(Of MOD_TiltMeter.SensorCollection), ByRef TYPE_GRAPH As Integer, ByRef gr As DEEPEX2014.correlationControl.CorrelationValuePicker, ByRef MyDate As Date, OptClearGraphs As Boolean, IncludeAll As Boolean)
             On Error Resume Next
             If OptClearGraphs = True Then gr.clearCurves()
+            gr.GraphControl.GraphPane.XAxis.Type = ZedGraph.AxisType.Linear
 
 
             gr.GraphControl.GraphPane.GraphObjList.Clear()
@@ -2330,6 +2332,7 @@ Module MOD_SENSOR_GRAPHS
         Public Shared Sub Update3DStressCollectionGraphsOnDate(ByRef L As List(Of MOD_TiltMeter.SensorCollection), ByRef TYPE_GRAPH As Integer, ByRef gr As DEEPEX2014.correlationControl.CorrelationValuePicker, ByRef MyDate As Date, OptClearGraphs As Boolean, IncludeAll As Boolean)
             On Error Resume Next
             If OptClearGraphs = True Then gr.clearCurves()
+            gr.GraphControl.GraphPane.XAxis.Type = ZedGraph.AxisType.Linear
 
 
             gr.GraphControl.GraphPane.GraphObjList.Clear()
@@ -2539,7 +2542,7 @@ Module MOD_SENSOR_GRAPHS
                                         n_temp = S.Name & "-" & S.Sensors(si).Name & "." & GREEK_DELTA_CAP
                                     Case TYPE_CHANNEL_RAW_DATA
                                         tDataY = S.ReturnChannelRawValueArray(si)
-                                        n_temp = S.Name & "-" & GREEK_DELTA & ".raw"
+                                        n_temp = S.Name & "-" & S.Sensors(si).Name & ".raw"
                                 End Select
                                 If tDataY IsNot Nothing Then
                                     MM = New DEEPEX2014.correlationControl.GraphCurve(n_temp, S.MyColor, tDataX, tDataY)
