@@ -155,6 +155,7 @@ Public Module MOD_SPT
                 For J As Integer = 0 To MyNP
                     S2.DP(J).Z = Me.DP(J).Z
                     S2.DP(J).SPT = Me.DP(J).SPT
+                    S2.DP(J).SPT0 = Me.DP(J).SPT0
                     S2.DP(J).SPT1 = Me.DP(J).SPT1
                     S2.DP(J).SPT2 = Me.DP(J).SPT2
                     S2.DP(J).SPT3 = Me.DP(J).SPT3
@@ -351,7 +352,8 @@ Public Module MOD_SPT
 
 
             ' Writes the upper bound, which FromString reads back as the last point index.
-            Dim N As Integer = DP.GetUpperBound(0)
+            Dim N As Integer = -1
+            If DP IsNot Nothing Then N = DP.GetUpperBound(0)
             s4 += N & vbNewLine
             If N >= 0 Then
                 For I As Integer = 0 To N
@@ -410,6 +412,7 @@ Public Module MOD_SPT
                 For I = iI To iIns + 1 Step -1
                     DP(I).Z = DP(I - 1).Z
                     DP(I).SPT = DP(I - 1).SPT
+                    DP(I).SPT0 = DP(I - 1).SPT0
                     DP(I).SPT1 = DP(I - 1).SPT1
                     DP(I).SPT2 = DP(I - 1).SPT2
                     DP(I).SPT3 = DP(I - 1).SPT3
@@ -604,7 +607,7 @@ Public Module MOD_SPT
                 S = SoilModel_ReturnE(S2, SVEcur, False)
                 If HA.Soil_EstimateE_FromSPT Then
                     DepthBelowSurface = Y_SurfaceGeneral(0, X, DS1, P3)
-                    DepthBelowSurface -= EL
+                    DepthBelowSurface -= EL - i * DS
                     DepthBelowSurface = Math.Max(DepthBelowSurface, 0)
                     S = P3.SPT_Records(DS1.SPTindex).SetElasticityAtElevation(DepthBelowSurface, S2, SVEcur, tempUserCode, P3.GeneralInfo)
                 End If
@@ -1046,6 +1049,7 @@ L0:
                 Case 3
                     Dim MyN60 As Double
                     Dim GwS As Double = 100
+                    If MyI.UnitSystem <> 2 Then GwS = GwS * UnitConvert(1).S / UnitConvert(MyI.UnitSystem - 1).S
                     MyN60 = Soil_EST_N60_LiaoWhitman(MySPT, MySVE, nEfficiency, MyI.UnitSystem, GwS, MyXL)
                     MyFr = EstimateFrictionFromSPT_KullhawyChen_2007(MyN60, IsRad, MyXL)
 
@@ -1063,6 +1067,7 @@ L0:
                     If IsRad Then MyF1 = MyF1 * (Math.PI / 180)
                     Dim MyN60, F3, GwS As Double
                     GwS = 100
+                    If MyI.UnitSystem <> 2 Then GwS = GwS * UnitConvert(1).S / UnitConvert(MyI.UnitSystem - 1).S
                     MyN60 = Soil_EST_N60_LiaoWhitman(MySPT, MySVE, nEfficiency, MyI.UnitSystem, GwS, MyXL)
                     F3 = EstimateFrictionFromSPT_KullhawyChen_2007(MyN60, IsRad, MyXL)
                     Dim cAvg As Double = 0.4
