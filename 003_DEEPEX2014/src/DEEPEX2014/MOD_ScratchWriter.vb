@@ -261,7 +261,12 @@ Public Module MOD_ScratchWriter
             FileClose(202)
             FileOpen(202, F1, OpenMode.Input)
             FileClose(203)
-            FileOpen(203, F2, OpenMode.Input)
+            Try
+                FileOpen(203, F2, OpenMode.Input)
+            Catch
+                FileClose(202)
+                Throw
+            End Try
             FileClose(204)
 
             Dim newLogFile As New ScratchWriter()
@@ -298,10 +303,12 @@ Public Module MOD_ScratchWriter
                                 .WriteMSG(tempS)
                             End If
                         Else
+                            BatchReadCalcString(s1, SS1, b1, myF1)
                             .WriteMSG("* Deep File " & i & " batch test OK :" & myF1)
                         End If
                     Loop
                 Catch ex As Exception
+                    .WriteMSG("* Comparison stopped at deep file " & i & ": " & ex.Message)
                 End Try
                 .CloseFile()
             End With
@@ -330,7 +337,12 @@ Public Module MOD_ScratchWriter
             FileClose(202)
             FileOpen(202, F1, OpenMode.Input)
             FileClose(203)
-            FileOpen(203, F2, OpenMode.Input)
+            Try
+                FileOpen(203, F2, OpenMode.Input)
+            Catch
+                FileClose(202)
+                Throw
+            End Try
             FileClose(204)
 
 
@@ -374,11 +386,14 @@ Public Module MOD_ScratchWriter
                                 .WriteMSG(tempS)
                             End If
                         Else
+                            BatchReadCalcString(s1, SS1, b1, myF1)
                             .WriteMSG("* Deep File " & i & " batch test OK :" & myF1)
                             B.CompletedB(ib, i - 1) = True
                         End If
                     Loop
                 Catch ex As Exception
+                    .WriteMSG("* Comparison stopped at deep file " & i & ": " & ex.Message)
+                    tempB = True
                 End Try
                 .CloseFile()
             End With
