@@ -418,7 +418,7 @@ Public Module MOD_SegmentalBlock
                 h = Round(h, u.rL)
                 b = Round(b, u.rL)
                 Btop = Round(Btop, u.rL)
-                Offset = Round(Offset, u.rL)
+                Offset = Round(Offset, u.rD)
                 OffsetTop = Round(OffsetTop, u.rD)
                 ShearKeyCap = Round(ShearKeyCap, u.rF)
                 gamma = Round(gamma, u.rF + 1)
@@ -427,14 +427,18 @@ Public Module MOD_SegmentalBlock
             ModifyUnitsCope(CopeTopL, u, DoRound)
             ModifyUnitsCope(CopeTopR, u, DoRound)
             ModifyUnitsCope(CopeBottomR, u, DoRound)
-            For Each p In pt
+            For i = 0 To pt.Count - 1
+                Dim p As Dpoint = pt(i)
                 p.X *= u.L
                 p.Y *= u.L
+                pt(i) = p
             Next
             If DoRound Then
-                For Each p In pt
+                For i = 0 To pt.Count - 1
+                    Dim p As Dpoint = pt(i)
                     p.X = Round(p.X, u.rL)
                     p.Y = Round(p.Y, u.rL)
+                    pt(i) = p
                 Next
             End If
         End Sub
@@ -504,9 +508,7 @@ Public Module MOD_SegmentalBlock
             Next
             'now rotate
             If THETArad <> 0 Then
-                For Each p In pts
-                    Rotate_Coordinates(p, xo, yo, THETArad)
-                Next
+                Rotate_Coordinates(pts, xo, yo, THETArad)
             End If
             Return pts
         End Function
@@ -633,6 +635,7 @@ Public Module MOD_SegmentalBlock
             gp.AddPolygon(p)
             gp.CloseFigure()
             g.DrawPath(MyPEN, gp)
+            gp.Dispose()
 
         End Sub
 
