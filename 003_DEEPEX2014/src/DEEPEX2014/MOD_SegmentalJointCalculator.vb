@@ -25,7 +25,10 @@ Namespace DEEPEX2014
                     Dim joint As SegmentalJointResultHolder = GenerateSegmentalJointResultForRINGs(t, t.Rings(i), i, nST, r, P3, offsetDX)
                     ' Rotation runs right after each ring is built because it needs every joint of
                     ' that ring.
-                    CalculateSegmentalJointRotation(joint, t, r, P3.GeneralInfo, nST)
+                    If joint Is Nothing Then Continue For
+                    If joint.L.Count > 0 Then
+                        CalculateSegmentalJointRotation(joint, t, r, P3.GeneralInfo, nST)
+                    End If
 
                     myresults.Add(joint)
 
@@ -60,8 +63,10 @@ Namespace DEEPEX2014
                     theta = TRING.SEGS(i).THETA2 + t2.THETA_DEG_ROTATE
 
                     Dim JX As SegmentalJointResults = SetSegmentalJointResult(t, TRING, nST, r, theta, i, i + 1, P3, offsetDX)
-                    JX.zFactor = t2.JointMomentFactorZ
-                    myresults.L.Add(JX)
+                    If JX IsNot Nothing Then
+                        JX.zFactor = t2.JointMomentFactorZ
+                        myresults.L.Add(JX)
+                    End If
 
                 Next i
 
@@ -73,8 +78,10 @@ Namespace DEEPEX2014
                 ' The closing joint links the last segment back to segment 0. With one segment it
                 ' links that segment to itself.
                 Dim JLAST As SegmentalJointResults = SetSegmentalJointResult(t, TRING, nST, r, theta, N, 0, P3, offsetDX)
-                JLAST.zFactor = t2.JointMomentFactorZ
-                myresults.L.Add(JLAST)
+                If JLAST IsNot Nothing Then
+                    JLAST.zFactor = t2.JointMomentFactorZ
+                    myresults.L.Add(JLAST)
+                End If
 
                 myresults.RingIndex = ringIndx
                 myresults.RingTemplate = TRING.TAG
@@ -159,7 +166,7 @@ Namespace DEEPEX2014
                 Dim [iN] As Integer = myresults.iNODE
 
                 ' If the result arrays hold fewer stages than nST, the exception ends the loop and
-                ' M, P and THETArot stay shorter than nST + 1 entries.
+                ' the missing entries of M, P and THETArot are filled with zeros.
                 Try
 
                     For ii As Integer = 0 To nST
@@ -180,7 +187,15 @@ Namespace DEEPEX2014
                     Next
 
                 Catch ex As Exception
-
+                    While myresults.M.Count <= nST
+                        myresults.M.Add(0.0#)
+                    End While
+                    While myresults.P.Count <= nST
+                        myresults.P.Add(0.0#)
+                    End While
+                    While myresults.THETArot.Count <= nST
+                        myresults.THETArot.Add(0.0#)
+                    End While
                 End Try
 
                 'determine INSIDE or outside joint
@@ -371,7 +386,7 @@ Namespace DEEPEX2014
                                                         P3.GeneralInfo.UnitD)
 
                         If J2.TYPE = 3 Then
-                            COVER2OUT = PT1 / 2 - EFFCX / 2
+                            COVER2OUT = PT2 / 2 - EFFCX / 2
                             COVER2IN = COVER2OUT
                             myresults.MyXML.Add_TwoParameterSubtract("offset", "max.2",
                                                        "0.5 t", "ring",
@@ -381,7 +396,7 @@ Namespace DEEPEX2014
                         Else
                             'set THETA and stresseso f convex joint
 
-                            Dim COVER2 As Double = PT1 / 2 - EFFCX / 2
+                            Dim COVER2 As Double = PT2 / 2 - EFFCX / 2
 
                             myresults.MyXML.Add_TwoParameterSubtract("offset", "max.2",
                                                       "0.5 t", "ring",
@@ -896,7 +911,7 @@ Namespace DEEPEX2014
                 ' earlier run.
                 o.ResetTBMchecks()
 
-                Dim TRING As TunnelRingTemplate = P3.TunnelData.RINGTEMPLATES(o.RingIndex)
+                Dim TRING As TunnelRingTemplate = TunnelRingTemplate.ReturnFromTag(P3.TunnelData.RINGTEMPLATES, o.RingTemplate)
                 Dim zMIN As Double = 0.0#
                 If TRING Is Nothing Then Return
 
@@ -1070,7 +1085,7 @@ Namespace DEEPEX2014
             End Sub
             Public Shared Sub CalculateCrackWidthsGasketAndErectionBolts(ByRef T As TunnelInstance, ByRef o As SegmentalJointResultHolder, ByRef P3 As Project3D_Deep, ByRef C As ConcreteCode, ByRef DS As DesignSection)
 
-                Dim TRING As TunnelRingTemplate = P3.TunnelData.RINGTEMPLATES(o.RingIndex)
+                Dim TRING As TunnelRingTemplate = TunnelRingTemplate.ReturnFromTag(P3.TunnelData.RINGTEMPLATES, o.RingTemplate)
                 If TRING Is Nothing Then Return
 
                 Dim TSEC As TunnelSection = TunnelSection.ReturnBasedOnTag(T.SectionTag, P3.TunnelSections)
@@ -1707,7 +1722,7 @@ Namespace DEEPEX2014
                 ' with an empty list.
                 If T.GasketOffsets.Count = 0 Then Return
 
-                Dim TRING As TunnelRingTemplate = P3.TunnelData.RINGTEMPLATES(r.RingIndex)
+                Dim TRING As TunnelRingTemplate = TunnelRingTemplate.ReturnFromTag(P3.TunnelData.RINGTEMPLATES, r.RingTemplate)
                 Dim GASKET As TunnelGasket = TunnelGasket.ReturnFromTag(P3.TunnelData.GASKETS, TRING.GASKET_TAG)
                 If GASKET Is Nothing Then Exit Sub
 
@@ -1753,7 +1768,7 @@ Namespace DEEPEX2014
 
                 r.MyXML.Add_SimpleEqual("Ring weight W", "sr", Math.Round(wLINING, P3.GeneralInfo.RoundF), P3.GeneralInfo.UnitF)
 
-                Dim PAN As SegmentalLining = SegmentalLining.ReturnFromTag(P3.TunnelData.PANELS, TRING.SEGS(0).TAG)
+                Dim PAN As SegmentalLining = SegmentalLining.ReturnFromTag(P3.TunnelData.PANELS, TRING.SEGS(0).SectionTag)
                 ' Falls back on SectionIndex when the tag lookup fails. PAN can still be Nothing,
                 ' and then the bursting checks are skipped.
                 If PAN Is Nothing Then
@@ -1838,7 +1853,7 @@ Namespace DEEPEX2014
 
                         If J2 IsNot Nothing Then
                             ' A joint with the same tag as the start joint is not checked twice.
-                            If J1.TAG = J2.TAG Then Continue For
+                            If J1 IsNot Nothing AndAlso J1.TAG = J2.TAG Then Continue For
                             Dim A2 As TunnelGaksetBurstingResults = CalculateJointSealBurstShear(sec, LF, J2, F0, P3, CC)
                             If A2 IsNot Nothing Then
                                 A2.Describe = "End joint"
@@ -1988,6 +2003,7 @@ Namespace DEEPEX2014
                 Dim RAT As Double = tauULS / (vc * P3.GeneralInfo.ConvFY)
 
                 XML.Add_FractionSimple("rat", "seal.shear.burst", "", GREEK_TAU, "uls", "", "", "v", "c", "", "", Math.Round(RAT, 3), " stress check (below 1 good design)")
+                myResults.MyXML.MyRow.AddRange(XML.MyRow)
 
                 myResults.AsReq = AsReq
                 myResults.zB = BURSTFORCE
