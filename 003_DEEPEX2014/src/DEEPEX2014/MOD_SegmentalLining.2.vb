@@ -131,9 +131,8 @@ Partial Module MOD_SegmentalLining
                 If S.taperLongStart = Seg.taperLongEnd And S.taperLongEnd = Seg.taperLongStart Then
                     ' Doubles in this method are compared exactly, with no tolerance, so values
                     ' must be identical to match.
-                    If overAllMatch = True Then IsReverseMatch = True
-                Else
-                    overAllMatch = False
+                    If overAllMatch = False Then IsReverseMatch = True
+                    overAllMatch = True
                 End If
 
                 '- both forward and reversee didn't match
