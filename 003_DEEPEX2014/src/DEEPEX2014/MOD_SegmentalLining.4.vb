@@ -88,7 +88,7 @@ Partial Module MOD_SegmentalLining
             Try
                 RC = DirectCast(P3.Linings(S.LiningId_final), reinforcedConcreteLining)
             Catch ex As Exception
-                myMSG = myMSG & "Tunnel lining section " & P3.Linings(S.LiningId_Initial).name & " is not concrete or not defined" & vbNewLine
+                myMSG = myMSG & "Tunnel lining section " & S.LiningId_final & " is not concrete or not defined" & vbNewLine
             End Try
 
 
@@ -137,7 +137,9 @@ Partial Module MOD_SegmentalLining
             Dim NEWLININGID As Integer
             Dim HAS_CHANGED As Boolean
 
-            Dim DesiredD As Double = S.r * 2
+            Dim InitialT As Double = 0
+            If S.HAS_INITIAL_PROP Then InitialT = P3.Linings(S.LiningId_Initial).heq
+            Dim DesiredD As Double = S.r * 2 - InitialT * 2
 
             ' A non-circular section is replaced by a circular clone with a new tag, and this
             ' instance is repointed to the clone.
@@ -150,7 +152,7 @@ Partial Module MOD_SegmentalLining
                 P3.TunnelSections.Add(NS)
                 T.SectionTag = NS.Tag
                 NEWLININGID = S.LiningId_final
-                DesiredD = NS.r * 2
+                DesiredD = NS.r * 2 - InitialT * 2
                 HAS_CHANGED = True
             Else
                 NEWLININGID = S.LiningId_final
@@ -193,17 +195,17 @@ Partial Module MOD_SegmentalLining
                             ' place, so the shared original section S is never changed.
                             If HAS_CHANGED Then
                                 Dim PS As TunnelSection = MOD_Tunnels.TunnelSection.ReturnBasedOnTag(T.SectionTag, P3.TunnelSections)
-                                PS.r = Rt.D / 2
+                                PS.r = Rt.D / 2 + InitialT
                             Else
                                 Dim NS As New TunnelSection(False)
                                 NS = S.Clone(False)
                                 NS.Tag = TunnelSection.GetNextTag
                                 NS.SHAPE_TYPE = 0
                                 NS.Name = "New tunnel section"
-                                NS.r = Rt.D / 2
+                                NS.r = Rt.D / 2 + InitialT
                                 P3.TunnelSections.Add(NS)
                                 T.SectionTag = NS.Tag
-                                NEWLININGID = S.LiningId_Initial
+                                NEWLININGID = S.LiningId_final
                                 HAS_CHANGED = True
                             End If
                             FOUND_DIAMETER_DIFF = True
