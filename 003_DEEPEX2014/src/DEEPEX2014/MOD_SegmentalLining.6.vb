@@ -193,6 +193,7 @@ Partial Module MOD_SegmentalLining
          ExcavationDiameter *= U.L
          TotalLength *= U.L
          ShieldLength *= U.L
+         NominalTorque *= U.M
          BreaktrhoughTorque *= U.M
          EPBpressure *= U.S
          RamShoeOutsideWidth *= U.Dx
@@ -215,6 +216,7 @@ Partial Module MOD_SegmentalLining
             TotalLength = Round(TotalLength, U.rL)
             ShieldLength = Round(ShieldLength, U.rL)
             ExcavationDiameter = Round(ExcavationDiameter, U.rL)
+            NominalTorque = Round(NominalTorque, U.rM)
             BreaktrhoughTorque = Round(BreaktrhoughTorque, U.rM)
             EPBpressure = Round(EPBpressure, U.rS)
             RamShoeInnerWidth = Round(RamShoeInnerWidth, U.rDx)
