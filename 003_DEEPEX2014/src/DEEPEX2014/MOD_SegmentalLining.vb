@@ -94,11 +94,11 @@ Partial Public Module MOD_SegmentalLining
             'offsets all of the segments in the ring
             'by the angle
             For Each aSEG As SegmentalLiningPositioned In SEGS
-                aSEG.THETA += ANG_DEG
+                aSEG.THETA_REF += ANG_DEG
                 ' Only one wrap is applied. 350+20 gives 10, but a result of exactly 360 is kept,
                 ' and sums above 720 or below -360 are left out of the 0..360 range.
-                If aSEG.THETA > 360 Then aSEG.THETA += -360
-                If aSEG.THETA < 0 Then aSEG.THETA = 360 + aSEG.THETA
+                If aSEG.THETA_REF > 360 Then aSEG.THETA_REF += -360
+                If aSEG.THETA_REF < 0 Then aSEG.THETA_REF = 360 + aSEG.THETA_REF
             Next
         End Sub
 
@@ -443,6 +443,7 @@ Partial Public Module MOD_SegmentalLining
             copy.width = Me.width
             copy.TAPER_CIRCUMFERANCE_TYPE = Me.TAPER_CIRCUMFERANCE_TYPE
             copy.ConcMatIndex = Me.ConcMatIndex
+            copy.Category = Me.Category
 
             Return copy
         End Function
@@ -467,6 +468,7 @@ Partial Public Module MOD_SegmentalLining
             Me.taperOffsetRight *= U.D
             Me.taperVerticalEnd *= U.D
             Me.taperVerticalStart *= U.D
+            Me.width *= U.D
 
             If DoRound Then
                 Me.HoneyCombOffset = Math.Round(Me.HoneyCombOffset, U.rD)
