@@ -218,8 +218,8 @@ Partial Module MOD_Seismic
                       ByRef UseCustomLineMode As Boolean, ByRef MySpaceS As String, ByRef OptRecordXMl As Boolean, ByRef MyXML As MOD_XmlResults.MyXML_Result,
                       ByRef MyWi As MOD_WallTemplate.WallInstance, ByRef P3 As MOD_3D_Project.Project3D_Deep)
         Try
-            ' EQ_kFlag 0 selects impervious, 1 pervious and -1 automatic. Any other value, or any
-            ' exception, leaves the wall's seismic pressures as they were.
+            ' EQ_kFlag 0 selects impervious, 1 pervious and -1 automatic. Any other value leaves
+            ' the wall's seismic pressures as they were. An exception is passed on to the caller.
             Select Case ST.EQ_kFlag
                 Case 0 : Call CALC_EQ_Wood_Impervious(MyN, DR_SIDE, MyW, ST, GWT, MyI, OptRecordXMl, MyXML)
                 Case 1 : Call CALC_EQ_Wood_Pervious(MyN, DR_SIDE, MyW, ST, GWT, MyI, OptRecordXMl, MyXML)
@@ -228,6 +228,7 @@ Partial Module MOD_Seismic
                                                       tempECHO, DS, UseCustomLineMode, MySpaceS, OptRecordXMl, MyXML, MyWi, P3)
             End Select
         Catch ex As Exception
+            Throw
         End Try
 
     End Sub
