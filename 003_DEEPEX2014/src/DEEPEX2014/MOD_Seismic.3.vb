@@ -474,6 +474,7 @@ Partial Module MOD_Seismic
 
             Try
                 EQB = TeQB / (MyW.RES.EL(topL) - MyW.RES.EL(jIndex))
+                If Double.IsNaN(EQB) OrElse Double.IsInfinity(EQB) Then EQB = 0
                 tempECHO = tempECHO & MySpaceS & "* Averaged seismic pressure EQK.ave = " & System.Math.Round(TeQB, 3) & "/H = " & System.Math.Round(EQB, 3) & MyI.UnitS & vbCrLf
             Catch ex As Exception
                 EQB = 0
