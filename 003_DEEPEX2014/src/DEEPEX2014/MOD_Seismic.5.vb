@@ -190,7 +190,7 @@ Partial Module MOD_Seismic
         End If
         tempECHO = tempECHO & MySpaceS & "* Ax= " & System.Math.Round(Ax, 3) & "g, Az= " & System.Math.Round(Az, 3) & "g, " & _
             "BetaWall= " & System.Math.Round((BetaW * 180 / Math.PI), 1) & "deg, " & _
-            "AlphaSurface= " & System.Math.Round((AlphaSurface * Math.PI / 180)) & "deg" & vbCrLf
+            "AlphaSurface= " & System.Math.Round((AlphaSurface * 180 / Math.PI), 1) & "deg" & vbCrLf
 
         PreviousSoil = -1
         If DR_SIDE <= 0 Then
@@ -544,10 +544,12 @@ Partial Module MOD_Seismic
         tempECHO = tempECHO + MySpaceS + "*     TOTAL HORIZONTAL SEISMIC THRUST DUE TO SOIL Feqk= " & System.Math.Round(Feqk, 3).ToString & MyI.UnitWL + vbCrLf
         If OptRecordXML Then
             MyXML.Add_SimpleEqual("F", "eqk", System.Math.Round(Feqk, MyI.RoundF), MyI.UnitF + " per " + MyI.UnitL + "(total soil seismic thrust)")
-            MyXML.Add_SimpleEqual("H", "", System.Math.Round(H_full, 3).ToString, MyI.UnitL)
         End If
         ' Dh and D_l are built from QeqL/QeqR only after this call.
         EQ_DistributeTrapezoid(ST, MyW, IAT, H_full, Feqk, iEndAct, iEndPass, tempECHO, MySpaceS, QeqL, QeqR, MyI, OptRecordXML, MyXML)
+        If OptRecordXML Then
+            MyXML.Add_SimpleEqual("H", "", System.Math.Round(H_full, 3).ToString, MyI.UnitL)
+        End If
         gWater = (GWT.g) * MyI.ConvG
         L_td = 1.0#
         L_td = 1.0# - Az
