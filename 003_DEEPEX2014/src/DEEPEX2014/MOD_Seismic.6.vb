@@ -202,7 +202,7 @@ Partial Module MOD_Seismic
             ST_Upper_EL = ST.SurfaceL(ST.SurfaceL.GetUpperBound(0)).Y
             If ST_Upper_EL < WaterElevL Then pTop = (WaterElevL - ST_Upper_EL) * GWT.g * MyI.ConvG
             For I = 0 To nDRN
-                Svt = MyW.SvL(I, MyN)
+                Svt = MyW.SvTL(I, MyN) - pTop
                 c = MyW.SpLI(I).c(MyN) * Cm
                 F = MyW.SpLI(I).Fr(MyN) * FM
                 ' Where effective vertical stress is not positive, Keff stays at its initial zero,
@@ -261,9 +261,9 @@ Partial Module MOD_Seismic
                     If MyW.SpRI(I).SoilIndex(MyN) <> SOILN Or I = nDRN Then
                         'Record
                         tempECHO = tempECHO & MySpaceS & "* Sample calculation at EL: " & Math.Round(MyW.RES.EL(I), 3) & vbCrLf
-                        ' The sampled node uses KEFF_R_SHI, which also writes to the report. Its
-                        ' Keff replaces the value computed just above for that node.
-                        Keff_I(I) = KEFF_R_SHI(F, c, aX, aY, Svt, validKeff, tempECHO, MySpaceS, MyI)
+                        ' The sampled node uses the same method as the other nodes, so its Keff
+                        ' matches the value computed just above for that node.
+                        Keff_I(I) = KEFF_R_Machairas_Iskander(F, c, aX, aY, Svt, validKeff, aSUR, MyW.BL(I))
                         EQI_SHI(I) = Svt * Keff_I(I)
                         tempECHO = tempECHO & MySpaceS & "*    Seismic pressure: " & "EQ= Sv.eff x Keffective = " & Math.Round(EQI_SHI(I), 3) & " " & MyI.UnitS & vbCrLf & vbCrLf
                         SOILN = MyW.SpRI(I).SoilIndex(MyN)
@@ -300,9 +300,9 @@ Partial Module MOD_Seismic
         tempECHO += MySpaceS & "*     TOTAL HORIZONTAL SEISMIC THRUST DUE TO SOIL Feqk= " & Math.Round(feqk, 3) & MyI.UnitWL & vbCrLf
 
         If OptRecordXML Then MyXML.Add_SimpleEqual("F", "eqk", Math.Round(feqk, MyI.RoundF), MyI.UnitF & " per " & MyI.UnitL & "(total soil seismic thrust)")
-        If OptRecordXML Then MyXML.Add_SimpleEqual("H", "", Math.Round(H, 3), MyI.UnitL)
         'Redistribute M-O soil induced seismic pressures as a trapezoid with centroid at 60% of H
         EQ_DistributeTrapezoid(ST, MyW, iSUR, H, feqk, nDRN, iSURL, tempECHO, MySpaceS, EQI_SHI, EQJ_SHI, MyI, OptRecordXML, MyXML)
+        If OptRecordXML Then MyXML.Add_SimpleEqual("H", "", Math.Round(H, 3), MyI.UnitL)
 
         gammaW = GWT.g * MyI.ConvG
         ayFactor = 1
