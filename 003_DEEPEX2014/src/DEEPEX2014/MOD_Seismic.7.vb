@@ -90,7 +90,7 @@ Partial Module MOD_Seismic
         ' force is applied.
         If ST.ActiveCFS.MyCFS Is Nothing Then Exit Function
 
-        MyXML.Add_SimpleText("Seismic forces to be determined from autosearch surfaces and applied as a trapezoid.")
+        If OptRecordXML Then MyXML.Add_SimpleText("Seismic forces to be determined from autosearch surfaces and applied as a trapezoid.")
 
         'Determine if Seismic Methods triangle or trapezoid are to be used, or jsut the largest below the surface.
         If ST.EQ_Hexc Then
@@ -477,6 +477,7 @@ ContinueFor_1:
                 FoundVoid = False
                 If ST.WaterIsPluggedRight Then
                     If MyW.RES.EL(i) >= SurR Then
+                        tempPressure = 0.0
                         GoTo ContinueFor_2
                     End If
                 End If
