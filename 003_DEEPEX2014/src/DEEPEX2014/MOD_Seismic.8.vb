@@ -456,15 +456,16 @@ Partial Module MOD_Seismic
         Else
             'when eqax=0 the solution is in auxialiary stage
             'when eqay is zero there is no seismic load
-            'in both cases it becomes 0/0 so setting to 1 gives the proper result
+            'in both cases ay is left as it was
             rapp_aytoax = 1
         End If
+        Dim axOld As Double = MyST.EQ_ax
 
         'Note that in old codes the amplification is averaged into the topography factor so dont remove it.....
         MyST.EQ_ax = Round(MyST.EQ_aHbase * MyST.EQ_S * MyST.EQ_St * Max(beta * alpha, 0.2) * MyST.EQ_Gamma, 3)
 
         'ay is a relative percentage of ax...the ratio ay/ax is kept the same
-        MyST.EQ_ay *= rapp_aytoax
+        If axOld <> 0 Then MyST.EQ_ay = MyST.EQ_ax * rapp_aytoax
         MyST.EQ_ay = Round(MyST.EQ_ay, 3)
 
 
