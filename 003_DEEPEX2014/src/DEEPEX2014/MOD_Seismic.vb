@@ -253,7 +253,7 @@ Partial Module MOD_Seismic
             ElSurf = ST.SurfaceL(ST.SurfaceL.GetUpperBound(0)).Y
             If ElSurf < WLe Then addW = (WLe - ElSurf) * GWT.g * MyI.ConvG
             For Z = 0 To Max_iZ
-                SvT = MyW.SvTL(Z, MyN)
+                SvT = MyW.SvTL(Z, MyN) - addW
                 'i,a type passive, j p type active
                 EQc = MyW.SpLI(Z).c(MyN) * CoeffDR
                 EQFr = MyW.SpLI(Z).Fr(MyN) * CorrKh_R
@@ -272,9 +272,9 @@ Partial Module MOD_Seismic
                 fEQIap(Z) = SvT * Kae(Z) * (1 - kv_max)
 
                 ' StressOK is replaced by this comparison, so the abort below depends only on
-                ' kh/(1-kv) against EQFr, not on what KEFF_R_SHI returned. Nodes with SvT <= 0
+                ' kh/(1-kv) against tan(EQFr) + c/((1-kv)SvT), EQFr in radians, not on what KEFF_R_SHI returned. Nodes with SvT <= 0
                 ' never abort.
-                If Kh_max_inv < EQFr Then
+                If Kh_max_inv < System.Math.Tan(EQFr) + EQc / ((1 - kv_max) * SvT) Then
                     StressOK = True
                 Else
                     StressOK = False
@@ -308,7 +308,7 @@ Partial Module MOD_Seismic
                 End If
                 fEQJap(Z) = SvT * kad(Z) * (1 - kv_max)
 
-                If Kh_max_inv < EQFr Then
+                If Kh_max_inv < System.Math.Tan(EQFr) + EQc / ((1 - kv_max) * SvT) Then
                     StressOK = True
                 Else
                     StressOK = False
@@ -357,7 +357,7 @@ Partial Module MOD_Seismic
                 'large excavation depth to SvT=0: this influences EQ and suddenly alphaK abd KEFF decrease reaching zero
                 'when EQFR is large (over 50): kae seems to become very low as Fr>45 increases and Svt gets higher than EQc
                 fEQIap(Z) = SvT * Kae(Z) * (1 - kv_max)
-                If Kh_max_inv < EQFr Then
+                If Kh_max_inv < System.Math.Tan(EQFr) + EQc / ((1 - kv_max) * SvT) Then
                     StressOK = True
                 Else
                     StressOK = False
@@ -385,7 +385,7 @@ Partial Module MOD_Seismic
                     End If
                 End If
                 fEQJap(Z) = SvT * kad(Z) * (1 - kv_max)
-                If Kh_max_inv < EQFr Then
+                If Kh_max_inv < System.Math.Tan(EQFr) + EQc / ((1 - kv_max) * SvT) Then
                     StressOK = True
                 Else
                     StressOK = False
@@ -438,7 +438,7 @@ Partial Module MOD_Seismic
                 fEQJap(Z) = 0.8 * EQavg - EQslope * (MyW.RES.EL(Max_iSur) - MyW.RES.EL(Z))
             Next Z
             If iZEXC < Max_iZ Then
-                fEQJap(Max_iSur) = 0
+                fEQIap(Max_iSur) = 0
                 For Z = iZEXC + 1 To Max_iZ
                     fEQIap(Z) = 0
                     fEQJap(Z) = 0
