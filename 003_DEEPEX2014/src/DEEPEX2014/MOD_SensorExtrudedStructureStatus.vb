@@ -270,6 +270,7 @@ Public Module MOD_SensorExtrudedStructureStatus
 
 
                                                     Next
+                                                    ETS.AlertStatus.SetMaxCategoryAndColor()
 
 
                                                 End If
