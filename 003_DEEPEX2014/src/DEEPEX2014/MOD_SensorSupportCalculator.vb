@@ -57,10 +57,13 @@ Public Module MOD_SensorSupportCalculator
         Public Shared Function Calculate(ByRef s As SensorToSupportConnector, ByRef P3 As Project3D_Deep, ByRef MyDate As Date, ByRef MyS As Saite) As SensorSupportResult
             Dim ss As New SensorSupportResult
             Dim MyF As Double = ReturnDesignForce(s, P3, MyDate, MyS)
+            ss.Force = MyF
+            ss.SUP_TYPE = s.TYPE
             Select Case s.TYPE
                 Case 0
                     Dim ia As Integer = Anchor3D.ReturnIndexFromTag(P3.Anchors3D, s.ITEM_TAG)
                     If ia < 0 Then Return Nothing
+                    ss.Index = ia
                     Dim na As Integer = P3.Anchors3D(ia).IsActive.GetUpperBound(0)
                     Dim sp As New Anchor3D(False, P3)
                     P3.Anchors3D(ia).CopyTo(sp, True)
@@ -91,6 +94,7 @@ Public Module MOD_SensorSupportCalculator
                 Case 1
                     Dim ist As Integer = Strut3DD.ReturnIndexFromTag(P3.Struts3D, s.ITEM_TAG)
                     If ist < 0 Then Return Nothing
+                    ss.Index = ist
                     Dim nstr As Integer = P3.Struts3D(ist).IsActive.GetUpperBound(0)
                     Dim str As New Strut3DD(False, P3)
                     P3.Struts3D(ist).CopyTo(str, True)
@@ -120,6 +124,7 @@ Public Module MOD_SensorSupportCalculator
                 Case 2
                     Dim iwc As Integer = WaleSegment.ReturnIndexFromTag(P3.WaleSegments, s.ITEM_TAG)
                     If iwc < 0 Then Return Nothing
+                    ss.Index = iwc
                     ' The waler check reads forces from the 3D frame results, so nothing is
                     ' produced until the frame has been calculated.
                     If P3.Frame3DisCalculated = False Then Return Nothing
