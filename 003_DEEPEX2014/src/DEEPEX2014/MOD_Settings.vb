@@ -99,16 +99,16 @@ Module MOD_Settings
                 ' The groups written by WriteSettingsToFile only affect layout.
                 If xdoc.GetElementsByTagName("defaultLogo").Count > 0 Then
                     currentXMLnode = DirectCast(xdoc.GetElementsByTagName("defaultLogo")(0), XmlElement)
-                    local_DefaultLogoFile = currentXMLnode.InnerXml
+                    local_DefaultLogoFile = currentXMLnode.InnerText
                 End If
                 If xdoc.GetElementsByTagName("company").Count > 0 Then
                     currentXMLnode = DirectCast(xdoc.GetElementsByTagName("company")(0), XmlElement)
-                    local_DefaultCompany = currentXMLnode.InnerXml
+                    local_DefaultCompany = currentXMLnode.InnerText
                 End If
 
                 If xdoc.GetElementsByTagName("engineer").Count > 0 Then
                     currentXMLnode = DirectCast(xdoc.GetElementsByTagName("engineer")(0), XmlElement)
-                    local_DefaultEngineer = currentXMLnode.InnerXml
+                    local_DefaultEngineer = currentXMLnode.InnerText
                 End If
                 If xdoc.GetElementsByTagName("language").Count > 0 Then
                     currentXMLnode = DirectCast(xdoc.GetElementsByTagName("language")(0), XmlElement)
@@ -355,7 +355,7 @@ Module MOD_Settings
                 ' collide with this tag. The element written under paratie is the one found.
                 If xdoc.GetElementsByTagName("location").Count > 0 Then
                     currentXMLnode = DirectCast(xdoc.GetElementsByTagName("location")(0), XmlElement)
-                    local_ParatieFolder = currentXMLnode.InnerXml
+                    local_ParatieFolder = currentXMLnode.InnerText
                 End If
 
             End If
@@ -380,13 +380,13 @@ Module MOD_Settings
         Dim GeneralNode = xdoc.CreateElement("general")
         SettingsNode.AppendChild(GeneralNode)
         Dim LogoNode = xdoc.CreateElement("defaultLogo")
-        LogoNode.InnerXml = local_DefaultLogoFile
+        LogoNode.InnerText = local_DefaultLogoFile
         GeneralNode.AppendChild(LogoNode)
         Dim CompanyNode = xdoc.CreateElement("company")
-        CompanyNode.InnerXml = local_DefaultCompany
+        CompanyNode.InnerText = local_DefaultCompany
         GeneralNode.AppendChild(CompanyNode)
         Dim EngineerNode = xdoc.CreateElement("engineer")
-        EngineerNode.InnerXml = local_DefaultEngineer
+        EngineerNode.InnerText = local_DefaultEngineer
         GeneralNode.AppendChild(EngineerNode)
         Dim languageNode = xdoc.CreateElement("language")
         languageNode.InnerXml = local_LangNumber.ToString
@@ -576,14 +576,13 @@ Module MOD_Settings
         Dim ParatieNode = xdoc.CreateElement("paratie")
         SettingsNode.AppendChild(ParatieNode)
         Dim ParatieLocationNode = xdoc.CreateElement("location")
-        ParatieLocationNode.InnerXml = local_ParatieFolder
+        ParatieLocationNode.InnerText = local_ParatieFolder
         ParatieNode.AppendChild(ParatieLocationNode)
-        ' Save errors are caught without a message, so the caller cannot tell whether the file was
-        ' written.
+        ' Save errors are caught and reported to the user with a message.
         Try
             xdoc.Save(settingsPath)
         Catch ex As Exception
-
+            MessageBox.Show("Error saving settings: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
