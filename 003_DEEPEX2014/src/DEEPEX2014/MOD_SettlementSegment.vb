@@ -188,6 +188,8 @@ Public Module MOD_SettlementSegment
             Dim xMIDDLE As Integer = Math.Round(MyXo + (x - MyG.Xmin) * MyG.ScaleX)
             Dim ymiddle As Integer = Math.Round(MyYo + (MyG.Ymax - y) * MyG.ScaleY)
             DrawSimpleMark(g, xMIDDLE, ymiddle, 3, True, 4, MyPEN, MyBrush, Nothing)
+            MyBrush.Dispose()
+            MyPEN.Dispose()
 
         End Sub
 
@@ -215,6 +217,8 @@ Public Module MOD_SettlementSegment
                 Dim xMIDDLE As Integer = Math.Round(MyXo + (x - MyG.Xmin) * MyG.ScaleX)
                 Dim ymiddle As Integer = Math.Round(MyYo + (MyG.Ymax - y) * MyG.ScaleY)
                 DrawSimpleMark(g, xMIDDLE, ymiddle, 3, True, 4, MyPEN, MyBrush, Nothing)
+                MyBrush.Dispose()
+                MyPEN.Dispose()
 
             End If
 
@@ -630,6 +634,7 @@ Public Module MOD_SettlementSegment
             StageSettl.Clear()
             MaxDV = 0
             MinDV = 0
+            MaxDH = 0
             ' Display maxima start at 1, so the colour and arrow scales never span less than 1,
             ' even when every settlement is zero.
             MaxDVshow = 1
@@ -658,7 +663,6 @@ Public Module MOD_SettlementSegment
 
                 If OPT01 = False Then
                     Dim g As New StageGlobalSettlement
-                    StageSettl.Add(g)
                     ' Stage 0 runs first, on this thread, with OptPassInit True. This builds the
                     ' tunnel and utility points once into InitTunnelPTS before any worker starts;
                     ' the workers then clone those points instead of rebuilding them.
@@ -673,15 +677,15 @@ Public Module MOD_SettlementSegment
 
                 For j = StartingStage To NoOfStages
 
-                    ' The worker reads this shared index when it starts. The pause below gives it
-                    ' time to do so before the next pass overwrites the index; without the pause
-                    ' several workers would compute the same stage.
+                    ' Each worker receives its stage index as the thread start argument, so a
+                    ' late start cannot read an index that a later pass has overwritten.
+                    ' LsTempIndex still records the last stage started.
                     LsTempIndex = j
 
                     b.Add(False)
-                    l.Add(New Threading.Thread(AddressOf CalculateStageSettlementSimple))
+                    l.Add(New Threading.Thread(AddressOf CalculateStageSettlementAt))
                     mmm = mmm + 1
-                    l(mmm).Start()
+                    l(mmm).Start(j)
                     Call wait(0.4)
 
                 Next
@@ -691,8 +695,8 @@ Public Module MOD_SettlementSegment
                 ' form responsive in the meantime.
                 Do While (b.Contains(False))
 
+                    Count = 0
                     For j = StartingStage To NoOfStages
-                        Count = 0
                         If StageSettl(j).IsCompletedB Then
                             b(j) = True
                             Count = Count + 1
@@ -777,6 +781,15 @@ Public Module MOD_SettlementSegment
             End With
 
             Call Application.DoEvents()
+
+        End Sub
+
+        Private Shared Sub CalculateStageSettlementAt(ByVal index As Object)
+
+            Dim i As Integer = CInt(index)
+            With GlobalSettlements3D.StageSettl
+                Call CalculateStageSettlement(.Item(i), .Item(i).StageNumber, MOD_3D_Project.Project3D)
+            End With
 
         End Sub
 
@@ -1392,7 +1405,7 @@ Public Module MOD_SettlementSegment
 
                         ' Position along the colour range. Example: MinDV and MinDVshow 0,
                         ' MaxDVshow 0.5 and DV 0.125 give 0.25.
-                        tval = (pointList(jp).DV - MinDV) / (MaxDVshow - MinDVshow)
+                        tval = (pointList(jp).DV - MinDVshow) / (MaxDVshow - MinDVshow)
                         MyColor = interpolatedcolor(tval)
                         pointList(jp).DrawPlan(g, MyG, MyXo, MyYo, MyColor)
                     Next
@@ -1417,7 +1430,7 @@ Public Module MOD_SettlementSegment
                         Dim tval1 As Double
                         Dim MyColor1 As Color
                         For j = 0 To pointList.Count - 1
-                            tval1 = (pointList(j).DV - MinDV) / (MaxDVshow - MinDVshow)
+                            tval1 = (pointList(j).DV - MinDVshow) / (MaxDVshow - MinDVshow)
                             MyColor1 = interpolatedcolor(tval1)
 
                             pointList(j).DrawPlanLimits(g, MyG, MyXo, MyYo, MyColor1)
@@ -1439,7 +1452,7 @@ Public Module MOD_SettlementSegment
                         Dim tval2 As Double
                         Dim MyColor2 As Color
                         For j = 0 To pointList.Count - 1
-                            tval2 = (pointList(j).DV - MinDV) / (MaxDVshow - MinDVshow)
+                            tval2 = (pointList(j).DV - MinDVshow) / (MaxDVshow - MinDVshow)
                             MyColor2 = interpolatedcolor(tval2)
                             pointList(j).DrawPlan(g, MyG, MyXo, MyYo, MyColor2)
 
@@ -1505,7 +1518,9 @@ Public Module MOD_SettlementSegment
 
                             '#ADD directions
                             L = CInt(RatioYY * pointList(jp).DXY)
-                            Draw_Arrow_From(g, 5, X, y, L, pointList(jp).DIRECTION, CStr(Math.Round(pointList(jp).DXY, 3)), True, New Pen(MyColor), Myfontsmall)
+                            Using ArrowPen As New Pen(MyColor)
+                                Draw_Arrow_From(g, 5, X, y, L, pointList(jp).DIRECTION, CStr(Math.Round(pointList(jp).DXY, 3)), True, ArrowPen, Myfontsmall)
+                            End Using
 
                         End If
 
@@ -1536,7 +1551,9 @@ Public Module MOD_SettlementSegment
 
                                     '#ADD directions
                                     L = CInt(RatioYY * pointList(j).DXY)
-                                    Draw_Arrow_From(g, 5, X, y, L, pointList(j).DIRECTION, CStr(Math.Round(pointList(j).DXY, 3)), True, New Pen(MyColor), Myfontsmall)
+                                    Using ArrowPen As New Pen(MyColor)
+                                        Draw_Arrow_From(g, 5, X, y, L, pointList(j).DIRECTION, CStr(Math.Round(pointList(j).DXY, 3)), True, ArrowPen, Myfontsmall)
+                                    End Using
 
                                 End If
 
@@ -1567,7 +1584,9 @@ Public Module MOD_SettlementSegment
 
                                     '#ADD directions
                                     L = CInt(RatioYY * pointList(j).DXY)
-                                    Draw_Arrow_From(g, 5, X, y, L, pointList(j).DIRECTION, CStr(Math.Round(pointList(j).DXY, 3)), True, New Pen(MyColor), Myfontsmall)
+                                    Using ArrowPen As New Pen(MyColor)
+                                        Draw_Arrow_From(g, 5, X, y, L, pointList(j).DIRECTION, CStr(Math.Round(pointList(j).DXY, 3)), True, ArrowPen, Myfontsmall)
+                                    End Using
 
                                 End If
 
@@ -1652,6 +1671,7 @@ Public Module MOD_SettlementSegment
             MygrPath.AddPolygon(pts)
 
             g.DrawPath(Pens.Blue, MygrPath)
+            MygrPath.Dispose()
 
         End Sub
 
@@ -1696,6 +1716,8 @@ Public Module MOD_SettlementSegment
                 g.FillPath(MyBrush, MygrPath)
 
             End If
+            MyBrush.Dispose()
+            MygrPath.Dispose()
 
         End Sub
 
@@ -1939,11 +1961,11 @@ Public Module MOD_SettlementSegment
                     path0.Add({segPts(segi)(0).x, segPts(segi)(0).y})
                     path0.Add({segPts(segi)(1).x, segPts(segi)(1).y})
 
-                    trapezeHT = segPts(segi)(0).z - stepHT
+                    Dim firstHT As Single = segPts(segi)(0).z - stepHT
 
                     Dim gPath = New displayPolygon
                     gPath.vertex = path0
-                    gPath.ht = trapezeHT
+                    gPath.ht = firstHT
 
                     output.Add(gPath)
 
