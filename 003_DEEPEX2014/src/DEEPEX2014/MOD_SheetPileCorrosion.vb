@@ -52,7 +52,7 @@ Public Module MOD_SheetPileCorrosion
             ' together with the losses. 0.375 over 50 years gives 0.0075 per year.
             Me.CorrosionRateSplashZone = Math.Round(Me.ThickLossSplashZone / Me.DesignLife, 5)
             Me.CorrosionRateSoil = Math.Round(Me.ThickLossSoil / Me.DesignLife, 5)
-            Me.CorrosionRateIntertidalZone = Math.Round(Me.ThickLossSplashZone / Me.DesignLife, 5)
+            Me.CorrosionRateIntertidalZone = Math.Round(Me.ThickLossIntertidalZone / Me.DesignLife, 5)
             ' MyU 1 converts from UnitConvert(1) to UnitConvert(0), and MyU above 2 converts to
             ' UnitConvert(MyU - 1). MyU 2, or below 1, keeps the defaults unconverted.
             If MyU = 1 Then
@@ -551,7 +551,7 @@ Public Module MOD_SheetPileCorrosion
                         ' not sit at mid-depth.
                         BMcorroded.Ixx = A1 * tWeb ^ 3 / 12 + tWeb * A1 * (L1 - 0.5 * tWeb - I1) ^ 2 + _
                                 A1 * tFlange ^ 3 / 12 + tFlange * A1 * (I1 - 0.5 * tFlange) ^ 2 + _
-                                tw1 * h1 ^ 3 / 12 + (I1 - 0.5 * L1) ^ 2 * tw1 * h1
+                                tw1 * h1 ^ 3 / 12 + (I1 - tFlange - 0.5 * h1) ^ 2 * tw1 * h1
                         MyXML.Add_SimpleEqual("I", "xx.final", CStr(Math.Round(BMcorroded.Ixx, MyI.RoundDX)), MyI.UnitI & " calculated about new centroid")
 
 
