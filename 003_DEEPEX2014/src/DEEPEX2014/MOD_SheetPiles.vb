@@ -905,7 +905,7 @@ Public Module MOD_SheetPiles
         BM.tw = SH.Tw
         If (BM.tw = 0) Then BM.tw = SH.A / (1.5 * OneFoot) 'estimation
         BM.W = SH.W
-        BM.J = 2.0# * BM.Ixx * Lz
+        BM.J = 2.0# * SH.Ixx * Lz
 
     End Sub
     ''' <summary>
@@ -1150,6 +1150,12 @@ Public Module MOD_SheetPiles
         path.CloseFigure()
         g.FillPath(drawingbrush, path)
         g.DrawPath(pen1, path)
+        pen1.Dispose()
+        drawingbrush.Dispose()
+        drawingbrushin.Dispose()
+        path.Dispose()
+        pathIN.Dispose()
+        mycharfont.Dispose()
 
 
     End Sub
@@ -1332,7 +1338,7 @@ Public Module MOD_SheetPiles
                 DATACOLUMN = 38
             Case MOD_WallTypeClass.WallTypeClass.TYPE_Combined_SheetPile_Pipes, MOD_WallTypeClass.WallTypeClass.TYPE_Combined_SheetPile_PipeFilledConcrete
                 M = ParentDirectory & "TXTdata\CombinedSheetPipePileData.txt"
-                DATACOLUMN = 2
+                DATACOLUMN = 9
         End Select
         FileOpen(FILENAME, M, OpenMode.Input)
         MyCBX.Items.Clear()
@@ -1408,8 +1414,8 @@ L1:     FileClose(FILENAME)
                         End Select
                         'founddes
                         MyCombSheet.Designation = DES
-                        MyCombSheet.Shape = sln(33)
-                        MyCombSheet.Country = sln(32)
+                        MyCombSheet.Shape = DES
+                        MyCombSheet.Country = sln(37)
                         MyData.SystemWidth = sln(5)
                         MyData.v = sln(6)
                         MyData.v1 = sln(7)
