@@ -46,8 +46,9 @@ Module MOD_SiteMasterLangStrings
             If Not folder.EndsWith("\") Then folder &= "\"
             Dim doc As New XmlDataDocument
             Dim langFile As String = folder & localFolder & "\" & CurrentLanguage.name & endingFileName & ".xml"
-            Dim reader As New IO.StreamReader(langFile, Text.Encoding.Default)
-            doc.Load(reader)
+            Using reader As New IO.StreamReader(langFile, Text.Encoding.Default)
+                doc.Load(reader)
+            End Using
             strings = doc.SelectSingleNode("Language").SelectSingleNode("ReportStrings")
         End Sub
     End Class
