@@ -44,8 +44,8 @@ Namespace DEEPEX2014
                 s.UsePileRef = UsePileRef
                 s.LocalRefDirectionRad = LocalRefDirectionRad
                 s.RefPT = RefPT.Clone
-                s.N1global = N1global
-                s.N2global = N2global
+                s.N1global = N1global.Clone
+                s.N2global = N2global.Clone
                 s.IsPileStrip = IsPileStrip
                 s.PileRefTag = PileRefTag
                 s.PileRefIndex = PileRefIndex
@@ -250,7 +250,7 @@ Namespace DEEPEX2014
                 For Each segm As SlabStrip In T
                     COS = FindAnglefromX(segm.N1, segm.N2)
 
-                    If Math.Round(Math.Tan(COS), 3) = Ls(0) Then
+                    If Math.Round(COS, 3) = Math.Round(Ls(0), 3) Then
                         pl_x = segm.ReturnPlacedReinforcementRatio(True, DslabDX)
                         Exit For
                     End If
@@ -691,6 +691,8 @@ Namespace DEEPEX2014
             Public Function Clone() As Rebar3D
                 Dim v As New Rebar3D
                 v.R = R
+                v.offset = offset
+                v.c = c
                 For Each y In N
                     v.N.Add(y.Clone)
                 Next
@@ -836,6 +838,9 @@ Namespace DEEPEX2014
                         Case "RTOPyy" : ReadReinforcementSetFromXML(n.ChildNodes, RTOPyy)
                         Case "RBOTxx" : ReadReinforcementSetFromXML(n.ChildNodes, RBOTxx)
                         Case "RBOTyy" : ReadReinforcementSetFromXML(n.ChildNodes, RBOTyy)
+                        Case "UseSameOnAll" : UseSameOnAll = n.InnerText
+                        Case "PileCapStripMode" : PileCapStripMode = n.InnerText
+                        Case "PileCapWidthUser" : PileCapWidthUser = n.InnerText
 
 
                         Case Else
