@@ -171,6 +171,7 @@ Public Module MOD_Slabs
         Next
 
         ' caption part
+        drawFont.Dispose()
         drawFont = New Font("Times New Roman", 12, FontStyle.Underline)
         StrI = "Table: Concrete Slab Data"
         ev.Graphics.DrawString(StrI, drawFont, drawBrush, LEFTX, TOPY)
@@ -183,7 +184,7 @@ Public Module MOD_Slabs
         ' With width 0 at index 0, the first column starts at LEFTX. The next columns start at
         ' +80, +120, +160 and so on.
         myWidth(0) = 0
-        For i = 1 To 14
+        For i = 1 To 15
             w = myWidth(i)
             h = 40
             xs = xs + myWidth(i - 1)
@@ -193,12 +194,14 @@ Public Module MOD_Slabs
             ev.Graphics.DrawRectangle(drawPen, xLeft, yTop, w, h)
             'end of first row
 
+            drawFont.Dispose()
             drawFont = New Font("Times New Roman", 8, FontStyle.Italic)
             ' The text is centred on an assumed 5 pixels per character for the titles. Body cells
             ' use 6 pixels, through the factor 3 below.
             xt = CInt(xLeft + w / 2 - M(i, 0).Length * 2.5)
             ev.Graphics.DrawString(M(i, 0), drawFont, drawBrush, xt, TOPY + 10)
 
+            drawFont.Dispose()
             drawFont = New Font("Times New Roman", 8, FontStyle.Regular)
             xt = CInt(xLeft + w / 2 - M(i, 1).Length * 2.5)
             ev.Graphics.DrawString(M(i, 1), drawFont, drawBrush, xt, TOPY + 25)
@@ -215,6 +218,9 @@ Public Module MOD_Slabs
 
         Next
         ' printer code end
+        drawFont.Dispose()
+        drawPen.Dispose()
+        drawBrush.Dispose()
 
         PrintSlabs = CInt(h + 20 * N)
 
@@ -477,9 +483,9 @@ Public Module MOD_Slabs
         i = i + Stemp.Length() + 1 ' END MARKER
 
         ' For files at 11.001 and later, these values are replaced by the Type read further down.
-        If IsRectB Then S.Type = 5
-        If IsTbeamB Then S.Type = 0
-        If IsRectB Then S.Type = 1
+        If IsRectB Then S.Type = 0
+        If IsTbeamB Then S.Type = 1
+        If IsCustomB Then S.Type = 5
 
         Stemp = GetTextToChar(e, i, nStop, DIVS, True)
         S.Ixx = CDbl(Stemp)
@@ -1285,7 +1291,7 @@ Public Module MOD_Slabs
             Duplicates = Mod_Math.Array_removeDuplicates(Iused)
             ' REMOVE NEGATIVE INDICES
             For i = Iused.GetUpperBound(0) To 0 Step -1
-                If Iused(i) < -1 Then Array_RemoveItem(Iused, i)
+                If Iused(i) < 0 Then Array_RemoveItem(Iused, i)
             Next
         End If
 
