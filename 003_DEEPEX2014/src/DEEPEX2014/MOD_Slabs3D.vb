@@ -88,7 +88,7 @@ Public Module MOD_Slabs3D
         Public Function GetFirstActiveStage(ByRef nMAX As Integer) As Integer
             Dim ST As Integer
             For ST = 0 To nMAX
-                If GetActiveState(ST) = True Then GetFirstActiveStage = ST : Exit Function
+                If GetActiveState((ST)) = True Then GetFirstActiveStage = ST : Exit Function
             Next
             Return -1
         End Function
@@ -102,7 +102,7 @@ Public Module MOD_Slabs3D
             If firstActive < 0 Then Return -1
             Dim ST As Integer
             For ST = firstActive To nMAX
-                If GetActiveState(ST) = False Then Return ST
+                If GetActiveState((ST)) = False Then Return ST
             Next
             Return -1
         End Function
