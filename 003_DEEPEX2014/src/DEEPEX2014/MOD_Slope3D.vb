@@ -963,7 +963,7 @@ Module MOD_Slope3D
                 End If
             End If
             ' Get the analysis results
-            CriticalSurface3D.Copy(SF)
+            If CriticalSurface3D.Columns Is Nothing Then CriticalSurface3D.Copy(SF)
             ' FSrotExists is set here whichever surface generator ran.
             FSrotExists = True
             Message3D = "Stage " & MyN & ": 3D Analysis complete - FS = " & Math.Round(FSrot3D, 3) & vbCrLf
@@ -1109,7 +1109,7 @@ Module MOD_Slope3D
             ' Calculate the 3D factor of safety
             Calculate3DFactorOfSafety(CurrentSurface3D, DS, MyN, MySoils, UserCode, MyB)
             ' If the current surface is more critical, replace the critical surface
-            If FSrot3D < CriticalSurface3D.FSrot3D OrElse CriticalSurface3D.FSrot3D = 0 Then
+            If CurrentSurface3D.FSrot3D < CriticalSurface3D.FSrot3D OrElse CriticalSurface3D.FSrot3D = 0 Then
                 ' A stored FSrot3D of 0 marks CriticalSurface3D as empty, so the first surface is
                 ' always kept. CopyTo copies the surface into the critical one rather than sharing
                 ' it, so a new CurrentSurface3D does not change it.
@@ -1171,7 +1171,7 @@ Module MOD_Slope3D
             ' Calculate the 3D factor of safety
             Calculate3DFactorOfSafety(CurrentSurface3D, DS, MyN, MySoils, UserCode, MyB)
             ' If the current surface is more critical, replace the critical surface
-            If FSrot3D < CriticalSurface3D.FSrot3D OrElse CriticalSurface3D.FSrot3D = 0 Then
+            If CurrentSurface3D.FSrot3D < CriticalSurface3D.FSrot3D OrElse CriticalSurface3D.FSrot3D = 0 Then
                 ' A stored FSrot3D of 0 means no critical surface has been kept yet.
                 CurrentSurface3D.CopyTo(CriticalSurface3D)
                 FSrot = CriticalSurface3D.FSrot2D
@@ -1212,7 +1212,7 @@ Module MOD_Slope3D
             ' Calculate the 3D factor of safety
             Calculate3DFactorOfSafety(CurrentSurface3D, DS, MyN, MySoils, UserCode, MyB)
             ' If the current surface is more critical, replace the critical surface
-            If FSrot3D < CriticalSurface3D.FSrot3D OrElse CriticalSurface3D.FSrot3D = 0 Then
+            If CurrentSurface3D.FSrot3D < CriticalSurface3D.FSrot3D OrElse CriticalSurface3D.FSrot3D = 0 Then
                 CurrentSurface3D.CopyTo(CriticalSurface3D)
                 FSrot = CriticalSurface3D.FSrot2D
                 FSrot3D = CriticalSurface3D.FSrot3D
@@ -1258,7 +1258,7 @@ Module MOD_Slope3D
             ' Calculate the 3D factor of safety
             Calculate3DFactorOfSafety(CurrentSurface3D, DS, MyN, MySoils, UserCode, MyB)
             ' If the current surface is more critical, replace the critical surface
-            If FSrot3D < CriticalSurface3D.FSrot3D OrElse CriticalSurface3D.FSrot3D = 0 Then
+            If CurrentSurface3D.FSrot3D < CriticalSurface3D.FSrot3D OrElse CriticalSurface3D.FSrot3D = 0 Then
                 CurrentSurface3D.CopyTo(CriticalSurface3D)
                 FSrot = CriticalSurface3D.FSrot2D
                 FSrot3D = CriticalSurface3D.FSrot3D
@@ -1321,7 +1321,7 @@ Module MOD_Slope3D
             ' Calculate 3D factor of safety
             Calculate3DFactorOfSafety(CurrentSurface3D, DS, MyN, MySoils, UserCode, MyB)
             ' If the current surface is more critical, replace the critical surface
-            If FSrot3D < CriticalSurface3D.FSrot3D OrElse CriticalSurface3D.FSrot3D = 0 Then
+            If CurrentSurface3D.FSrot3D < CriticalSurface3D.FSrot3D OrElse CriticalSurface3D.FSrot3D = 0 Then
                 CurrentSurface3D.CopyTo(CriticalSurface3D)
                 FSrot = CriticalSurface3D.FSrot2D
                 FSrot3D = CriticalSurface3D.FSrot3D
@@ -1541,11 +1541,11 @@ Module MOD_Slope3D
                 Dim waterPressureRight As Double = P3.Uwater3D(MyN, rightMid.X, rightMid.Y, rightMid.Z)
                 ' Calculate the face areas at these locations
                 Dim heightLeft As Double = Math.Abs(sliceCoord.TopLeft.Z - sliceCoord.BottomLeft.Z)
-                ' The depth is the Y distance between the front and back corners of the face.
-                Dim depthLeft As Double = Math.Abs(sliceCoord.TopLeftBack.Y - sliceCoord.TopLeft.Y)
+                ' The depth is the distance between the front and back corners of the face.
+                Dim depthLeft As Double = Math.Sqrt((sliceCoord.TopLeftBack.X - sliceCoord.TopLeft.X) ^ 2 + (sliceCoord.TopLeftBack.Y - sliceCoord.TopLeft.Y) ^ 2 + (sliceCoord.TopLeftBack.Z - sliceCoord.TopLeft.Z) ^ 2)
                 Dim areaLeft As Double = heightLeft * depthLeft
                 Dim heightRight As Double = Math.Abs(sliceCoord.TopRight.Z - sliceCoord.BottomRight.Z)
-                Dim depthRight As Double = Math.Abs(sliceCoord.TopRightBack.Y - sliceCoord.TopRight.Y)
+                Dim depthRight As Double = Math.Sqrt((sliceCoord.TopRightBack.X - sliceCoord.TopRight.X) ^ 2 + (sliceCoord.TopRightBack.Y - sliceCoord.TopRight.Y) ^ 2 + (sliceCoord.TopRightBack.Z - sliceCoord.TopRight.Z) ^ 2)
                 Dim areaRight As Double = heightRight * depthRight
                 ' Calculate effective normal stress at these locations
                 Dim normalStressLeft As Double = slice.sveL - waterPressureLeft
@@ -1687,7 +1687,7 @@ Module MOD_Slope3D
             ' Calculate 3D factor of safety
             Calculate3DFactorOfSafety(CurrentSurface3D, DS, MyN, MySoils, UserCode, MyB)
             ' If the current surface is more critical, replace the critical surface
-            If FSrot3D < CriticalSurface3D.FSrot3D OrElse CriticalSurface3D.FSrot3D = 0 Then
+            If CurrentSurface3D.FSrot3D < CriticalSurface3D.FSrot3D OrElse CriticalSurface3D.FSrot3D = 0 Then
                 CurrentSurface3D.CopyTo(CriticalSurface3D)
                 FSrot = CriticalSurface3D.FSrot2D
                 FSrot3D = CriticalSurface3D.FSrot3D
@@ -1705,6 +1705,7 @@ Module MOD_Slope3D
             distRight = centerDistance + radius
             ' Search increment along the diameter
             Dim searchIncrement = radius / 50
+            If searchIncrement = 0 Then Return False
             ' Find left intersection
             Dim leftIntersectionFound = False
             ' The diameter is scanned in steps of radius / 50, which is 101 samples. Example:
@@ -1846,7 +1847,7 @@ Module MOD_Slope3D
             ' Calculate 3D factor of safety
             Calculate3DFactorOfSafety(CurrentSurface3D, DS, MyN, MySoils, userCode, MyB)
             ' If the current surface is more critical, replace the critical surface
-            If FSrot3D < CriticalSurface3D.FSrot3D OrElse CriticalSurface3D.FSrot3D = 0 Then
+            If CurrentSurface3D.FSrot3D < CriticalSurface3D.FSrot3D OrElse CriticalSurface3D.FSrot3D = 0 Then
                 CurrentSurface3D.CopyTo(CriticalSurface3D)
                 FSrot = CriticalSurface3D.FSrot2D
                 FSrot3D = CriticalSurface3D.FSrot3D
@@ -1905,8 +1906,8 @@ Module MOD_Slope3D
                 ' For a portion of circle in the plane coordinate system
                 ' Map t to an angle: starting at bottom of circle
                 '  Here 'sliding away' works to sliding direction
-                Dim angle As Double = Math.PI + (1 - t) * Math.PI  ' π to 2π (bottom half)
-                ' Angles fall from 1.95 pi at i = 1 to 1.05 pi at i = 19, so every interior point
+                Dim angle As Double = Math.PI + t * Math.PI  ' π to 2π (bottom half)
+                ' Angles rise from 1.05 pi at i = 1 to 1.95 pi at i = 19, so every interior point
                 ' has sin < 0 and lies on the lower half of the circle.
                 Dim pointDist = centerDistance + radius * Math.Cos(angle)
                 Dim pointDepth = centerDepth + radius * Math.Sin(angle)
@@ -2005,7 +2006,7 @@ Module MOD_Slope3D
             ' Calculate the 3D factor of safety
             Calculate3DFactorOfSafety(CurrentSurface3D, DS, MyN, MySoils, userCode, MyB)
             ' If the current surface is more critical, replace the critical surface
-            If FSrot3D < CriticalSurface3D.FSrot3D OrElse CriticalSurface3D.FSrot3D = 0 Then
+            If CurrentSurface3D.FSrot3D < CriticalSurface3D.FSrot3D OrElse CriticalSurface3D.FSrot3D = 0 Then
                 CurrentSurface3D.CopyTo(CriticalSurface3D)
                 FSrot = CriticalSurface3D.FSrot2D
                 FSrot3D = CriticalSurface3D.FSrot3D
@@ -2063,8 +2064,8 @@ Module MOD_Slope3D
                 Dim t As Double = i / nPoints  ' Parameter from 0 to 1
                 ' For a portion of circle from left intersection to right intersection
                 ' Map t to an angle based on the intersection points
-                Dim angle As Double = Math.PI + (1 - t) * Math.PI  ' π to 2π (bottom half)
-                ' Angles fall from 1.95 pi to 1.05 pi, giving points on the lower half of the
+                Dim angle As Double = Math.PI + t * Math.PI  ' π to 2π (bottom half)
+                ' Angles rise from 1.05 pi to 1.95 pi, giving points on the lower half of the
                 ' circle.
                 Dim x = centerX + radius * Math.Cos(angle)
                 Dim z = centerZ + radius * Math.Sin(angle)
@@ -2086,6 +2087,7 @@ Module MOD_Slope3D
             xRight = centerX + radius
             ' Search increment along the diameter
             Dim searchIncrement = radius / 50
+            If searchIncrement = 0 Then Return False
             ' Find left intersection
             Dim leftIntersectionFound = False
             ' The diameter is scanned in steps of radius / 50 against the upper-half circle
