@@ -277,7 +277,7 @@ Partial Module MOD_SlopeActivePassive
 
             ' Reinitialize stagnant particles
             For Each stagnantIndex As Integer In stagnantParticleIndices
-                If stagnantIndex < stagnantParticleIndices.Count / 2 Then
+                If stagnantParticleIndices.IndexOf(stagnantIndex) < stagnantParticleIndices.Count / 2 Then
                     ' The particle is a Structure, so passing the array element ByRef resets it in
                     ' place. Passing a copy would leave the swarm unchanged.
                     ReinitializeParticle(MyForceSwarm(stagnantIndex), False, DS, MyN, tempUserCode, MyB, MySoils, P3)
@@ -298,7 +298,7 @@ Partial Module MOD_SlopeActivePassive
 
             ' Reinitialize stagnant particles
             For Each stagnantIndex As Integer In stagnantParticleIndices
-                If stagnantIndex < stagnantParticleIndices.Count / 2 Then
+                If stagnantParticleIndices.IndexOf(stagnantIndex) < stagnantParticleIndices.Count / 2 Then
                     ReinitializeParticle(MyForceSwarm(stagnantIndex), True, DS, MyN, tempUserCode, MyB, MySoils, P3)
                 End If
             Next
@@ -717,12 +717,12 @@ Partial Module MOD_SlopeActivePassive
             ' with halves going to even.
             numPTS = CInt((TopEL - EL(iIns)) / DZZ)
             deltaZ = ((TopEL - EL(iIns)) / numPTS)
-            If deltaZ < DZZ Then
+            If deltaZ > DZZ Then
                 numPTS = numPTS + 1
                 deltaZ = ((TopEL - EL(iIns)) / numPTS)
             End If
-            ' For example, a gap of 13 with DZZ 5 gives numPTS 3 and deltaZ 4.33. That spacing is
-            ' below DZZ, so numPTS becomes 4 and deltaZ 3.25. Three points are inserted, starting
+            ' For example, a gap of 12 with DZZ 5 gives numPTS 2 and deltaZ 6. That spacing is
+            ' above DZZ, so numPTS becomes 3 and deltaZ 4. Two points are inserted, starting
             ' with the lowest, all at index iIns.
             For i = numPTS - 1 To 1 Step -1
                 ELins = TopEL - i * deltaZ
