@@ -475,7 +475,7 @@ Partial Module MOD_SlopeActivePassive
             Next
 
 
-            ' STEP 3 : define minimum layerwise lateral pressures 
+            ' STEP 3 : define maximum layerwise lateral pressures 
             For i As Integer = 0 To rangeSize - 1
                 Dim elevation As Double = MyW.RES.EL(startIdx + i)
                 Dim inBoundaryExtension As Boolean =
@@ -498,10 +498,10 @@ Partial Module MOD_SlopeActivePassive
                     UppBound = 2 * SVpres + 60
                 End If
 
-                ' Max keeps the larger value, so this limit is a floor. It only raises pressures.
-                ' Because Step 3 runs after Step 2, it can undo the upward decrease that Step 2
-                ' produced.
-                smoothedPressures(i) = Math.Max(smoothedPressures(i), UppBound)
+                ' Min keeps the smaller value, so this limit is a cap. It only lowers pressures.
+                ' Because Step 3 runs after Step 2, the cap has the final say over the values that
+                ' Step 2 produced.
+                smoothedPressures(i) = Math.Min(smoothedPressures(i), UppBound)
 
             Next
 
