@@ -300,6 +300,7 @@ Partial Module MOD_SlopeActivePassive
                     If MyCFS(J).MyDetect.IsDetected(MyX, MyY) = True Then
                         MyDetIndx = J
                         MyS = J & ": " & ADD_des & " " & MyCFS(J).ReturnQuickDescription(MyI)
+                        IsDetected = True
                         Exit For
                     End If
                 Next
