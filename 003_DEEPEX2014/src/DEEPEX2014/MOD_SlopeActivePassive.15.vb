@@ -31,8 +31,8 @@ Partial Module MOD_SlopeActivePassive
                     ' When this stage was already run and its stored calculator is valid, that
                     ' stored result stands in for its own case. Only the other case is recomputed,
                     ' and one of DO2D and DO3D always stays True.
-                    If ST.ActiveCFS.Is3D = False Then DO3D = False
-                    If ST.ActiveCFS.Is3D = True Then DO2D = False
+                    If ST.ActiveCFS.Is3D = False Then DO2D = False
+                    If ST.ActiveCFS.Is3D = True Then DO3D = False
 
                 End If
 
