@@ -220,7 +220,7 @@ Partial Module MOD_SlopeActivePassive
                             'UPDATE
 
                             NA = N_Soil_L_R
-                            FhActPrev = FhActi
+                            FhActPrev = FHs(i_FIRST_SUPERFIC)
 
                         End If
 
@@ -320,7 +320,7 @@ Partial Module MOD_SlopeActivePassive
 
                             'UPDATE
                             NA = N_Soil_L_R
-                            FhActPrev = FhActi
+                            FhActPrev = FHs(i_FIRST_SUPERFIC)
 
                         End If
 
@@ -603,9 +603,8 @@ Partial Module MOD_SlopeActivePassive
             End Select
 
             If DR_SIDE <= 0 Then
-                ' With no Step the loop advances by 1 radian from the smaller bound, so a range
-                ' narrower than 1 rad is tried only at its lower angle.
-                For i = Math.Min(radMin, radMax) To Math.Max(radMin, radMax)
+                ' The loop advances by 1 degree from the smaller bound to the larger one.
+                For i = Math.Min(radMin, radMax) To Math.Max(radMin, radMax) Step RAD(1)
                     ' Only planes dipping down toward the wall side are tried; sin < -0.05 also
                     ' skips planes within about 3 degrees of horizontal.
                     If Math.Cos(i) > 0 And Math.Sin(i) < -0.05 Then
@@ -619,7 +618,7 @@ Partial Module MOD_SlopeActivePassive
                     End If
                 Next
             Else
-                For i = Math.Min(radMin, radMax) To Math.Max(radMin, radMax)
+                For i = Math.Min(radMin, radMax) To Math.Max(radMin, radMax) Step RAD(1)
                     If Math.Cos(i) < 0 And Math.Sin(i) < -0.05 Then
                         alpha = Math.Atan(Math.Abs(Math.Sin(i) / Math.Cos(i)))
                         myr = ActiveSoilPressureWedge(myphiRad, myDelta, aSUR, alpha, mycoh, svt, u, adhFactor:=adhFACTOR, IsRAD:=True)
