@@ -82,7 +82,7 @@ Partial Module MOD_SlopeActivePassive
             End If
 
             If DR_SIDE <= 0 Then
-                For i = Math.Min(AngleA, AngleB) To Math.Max(AngleA, AngleB)
+                For i = Math.Min(AngleA, AngleB) To Math.Max(AngleA, AngleB) Step RAD(1)
                     ' Requiring sin < -0.05 keeps the plane inclination above about 2.87°. This
                     ' keeps sin²(theta) and the wedge terms away from zero.
                     If Math.Cos(i) > 0 And Math.Sin(i) < -0.05 Then
@@ -99,7 +99,7 @@ Partial Module MOD_SlopeActivePassive
                     End If
                 Next
             Else
-                For i = Math.Min(AngleA, AngleB) To Math.Max(AngleA, AngleB)
+                For i = Math.Min(AngleA, AngleB) To Math.Max(AngleA, AngleB) Step RAD(1)
                     If Math.Cos(i) < 0 And Math.Sin(i) < -0.05 Then
                         PH = Math.Atan(Math.Abs(Math.Sin(i) / Math.Cos(i)))
                         delta = SeismicActiveSoilPressureWedge(phi, beta, aSUR, PH, c, svt, u, ax, ay, adhFACTOR, True, 0, True)
@@ -291,25 +291,27 @@ Partial Module MOD_SlopeActivePassive
             End If
 
 
+            emaN = -1
             If RS_SIDE <= 0 Then
-                For i = Math.Min(AngleA, AngleB) To Math.Max(AngleA, AngleB)
+                For i = Math.Min(AngleA, AngleB) To Math.Max(AngleA, AngleB) Step RAD(1)
                     If Math.Cos(i) > 0 And Math.Sin(i) < -0.05 Then
                         PH = Math.Atan(Math.Abs(Math.Sin(i) / Math.Cos(i)))
                         ' The same argument order applies: wall friction goes into delta, aSUR
                         ' into the ground slope and PH into theta.
                         delta = PassiveSoilPressureWedge(phi, beta, aSUR, PH, c, svt, u, adhFACTOR, True, 0, True)
-                        emaN = Math.Max(delta, emaN)
+                        emaN = If(emaN < 0, delta, Math.Min(delta, emaN))
                     End If
                 Next
             Else
-                For i = Math.Min(AngleA, AngleB) To Math.Max(AngleA, AngleB)
+                For i = Math.Min(AngleA, AngleB) To Math.Max(AngleA, AngleB) Step RAD(1)
                     If Math.Cos(i) < 0 And Math.Sin(i) < -0.05 Then
                         PH = Math.Atan(Math.Abs(Math.Sin(i) / Math.Cos(i)))
                         delta = PassiveSoilPressureWedge(phi, beta, aSUR, PH, c, svt, u, adhFACTOR, True, 0, True)
-                        emaN = Math.Max(delta, emaN)
+                        emaN = If(emaN < 0, delta, Math.Min(delta, emaN))
                     End If
                 Next
             End If
+            If emaN < 0 Then emaN = 0
 
             Return emaN
 
