@@ -148,6 +148,12 @@ Partial Module MOD_SlopeActivePassive
                 FXcalc = CustomSurface_HorizontalForce(UseActiveTC, True, P, MyN, DS, tempUserCode, MyB, MySoils, SL, SLmin, EQKmin, Windex, UserSoilCase1,
                                                     Xground, Zground, UseCustomLineMode, SLL, UseSlopeCodeB, y3Dmin, y3Dmax, OptUseEQK, IncludeSurchargesY, IncludeSurchargesX, 0.0, 0.0, 0.0, CanRound, True,
                                                     Is3D, Width3D, UseSVE3DLimit, SVE3Dmax, Efactor, IncludeNailsInRes, P3)
+                If OptUseEQK Then
+                    FXnoEQ = CustomSurface_HorizontalForce(UseActiveTC, True, P, MyN, DS, tempUserCode, MyB, MySoils, SL, SLmin, EQKmin, Windex, UserSoilCase1,
+                                                    Xground, Zground, UseCustomLineMode, SLL, UseSlopeCodeB, y3Dmin, y3Dmax, False, IncludeSurchargesY, IncludeSurchargesX, 0.0, 0.0, 0.0, CanRound, True,
+                                                    Is3D, Width3D, UseSVE3DLimit, SVE3Dmax, Efactor, IncludeNailsInRes, P3)
+                    FX_EQ = FXcalc - FXnoEQ
+                End If
             Else
                 Dim FXmin2, FXmin10 As Double
                 ' A trial is kept only if its force is positive and larger than the best so far.
@@ -297,7 +303,7 @@ Partial Module MOD_SlopeActivePassive
                         End If
                     Next
                 Else
-                    myline.Copy(myline, myline00)
+                    myline00.Copy(myline00, myline)
                 End If
 
                 ' If neither pass found a usable surface, there is nothing to refine.
@@ -482,7 +488,7 @@ Partial Module MOD_SlopeActivePassive
                 Dim nFail1, nfail2 As Integer
                 nFail1 = 0
                 nfail2 = 0
-                Dim Retract, CanRetract As Boolean
+                Dim Retract, CanRetract, GrowStep As Boolean
                 Dim DDD As Double
 
                 For i0 = 0 To nPmin
@@ -494,6 +500,8 @@ Partial Module MOD_SlopeActivePassive
                             ' search stops and reports 0.
                             If i0 > ZeroFxIter And FXmin <= 0.0 Then
                                 FXcalc = 0.0
+                                FXnoEQ = 0.0
+                                FX_EQ = 0.0
                                 Exit For
                             End If
                             '   START MOVING NODES
@@ -509,6 +517,7 @@ Partial Module MOD_SlopeActivePassive
                             End Select
 
                             DXii = Math.Abs(AUTO_ReturnNormalDelta(DXDnorm(Seg1)))
+                            If GrowStep Then DXii = Math.Max(DXii * 3, 1.0) : GrowStep = False
                             DZZi = Math.Abs(AUTO_ReturnNormalDelta(DYDnorm(Seg1)))
 
                             ' The first and last nodes only move horizontally.
@@ -547,10 +556,10 @@ Partial Module MOD_SlopeActivePassive
                                 ' becomes 20. An end node is skipped with Continue For.
                                 nFail1 += 1
                                 If nFail1 > LowFxCntMax Then
-                                    DXii = Math.Max(DXii * 3, 1.0)
                                     nFail1 = CInt(nFail1 * 0.5)
                                     nfail2 += 1
                                     If nfail2 >= 2 Then GoTo 12
+                                    GrowStep = True
                                 End If
 
                                 GoTo 10
@@ -574,7 +583,9 @@ Partial Module MOD_SlopeActivePassive
                                 SlopeStabIsCalculated = True
                                 '   COMMENCE EQ-K CALCULATIONS
                                 If OptUseEQK Then
-                                    FXnoEQ = CustomSurface_HorizontalForce(UseActiveTC, True, P, MyN, DS, tempUserCode, MyB, MySoils, SL, SLmin, EQKmin, Windex, UserSoilCase1, Xground, Zground, UseCustomLineMode, myline, UseSlopeCodeB, y3Dmin, y3Dmax, False, False, False, 0.0, 0.0, 0.0, CanRound, True, Is3D, Width3D, UseSVE3DLimit, SVE3Dmax, Efactor, IncludeNailsInRes, P3)
+                                    ' The last trial move is taken back so the best surface is evaluated.
+                                    myline00.PT(Seg1) = MyPTnew
+                                    FXnoEQ = CustomSurface_HorizontalForce(UseActiveTC, True, P, MyN, DS, tempUserCode, MyB, MySoils, SL, SLmin, EQKmin, Windex, UserSoilCase1, Xground, Zground, UseCustomLineMode, myline00, UseSlopeCodeB, y3Dmin, y3Dmax, False, False, False, 0.0, 0.0, 0.0, CanRound, True, Is3D, Width3D, UseSVE3DLimit, SVE3Dmax, Efactor, IncludeNailsInRes, P3)
                                     FX_EQ = FXcalc - FXnoEQ
                                 Else
                                     '   OPTSEISMIC IS NOT SELECTED - RETURN NOEQ AS EQUAL TO FX
@@ -767,6 +778,10 @@ Partial Module MOD_SlopeActivePassive
                     End Try
 
                 Next
+                If i0 > nPmin And OptUseEQK Then
+                    FXnoEQ = CustomSurface_HorizontalForce(UseActiveTC, True, P, MyN, DS, tempUserCode, MyB, MySoils, SL, SLmin, EQKmin, Windex, UserSoilCase1, Xground, Zground, UseCustomLineMode, myline00, UseSlopeCodeB, y3Dmin, y3Dmax, False, False, False, 0.0, 0.0, 0.0, CanRound, True, Is3D, Width3D, UseSVE3DLimit, SVE3Dmax, Efactor, IncludeNailsInRes, P3)
+                    FX_EQ = FXcalc - FXnoEQ
+                End If
             End If
 
             ' With OptUseEQK, FX reports the non-seismic part and FX_EQ holds the seismic part. A
