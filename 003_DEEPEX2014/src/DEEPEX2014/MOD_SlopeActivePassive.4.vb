@@ -131,7 +131,7 @@ Partial Module MOD_SlopeActivePassive
         End Function
 
         Public Sub CopySlicesToCriticalStageSurface(ByRef MySL As MOD_SlopeStabl.SlidingSurface)
-            CopySlicesToCriticalStageSurface(MySL)
+            CopySlicesTo(MySL)
         End Sub
 
         'Generates a set of trial surfaces spread between the search limits of the moving side
