@@ -331,7 +331,7 @@ Partial Module MOD_SlopeActivePassive
                         randomIndex = Math.Max(n1, Math.Min(n3, randomIndex))
 
                         'Track point attempt
-                        If randomIndex <= lastPt Then
+                        If randomIndex <= pointAttemptCount.GetUpperBound(0) Then
                             pointAttemptCount(randomIndex) += 1
                         End If
 
@@ -402,7 +402,7 @@ Partial Module MOD_SlopeActivePassive
                                 'Always accept better solutions
                                 acceptSurface = True
                                 'Track successful points for biased selection
-                                If randomIndex <= lastPt Then
+                                If randomIndex <= pointSuccessCount.GetUpperBound(0) Then
                                     pointSuccessCount(randomIndex) += 1
                                 End If
                             Else
@@ -468,12 +468,12 @@ Partial Module MOD_SlopeActivePassive
                 End If
 
                 'DYNAMIC ADAPTIVE movement scale decay
-                Dim decayRate As Double = AUTO_SearchFraction * (2 - MovementScaleAdjust)
+                Dim decayRate As Double = AUTO_SearchFraction * Math.Max(2 - MovementScaleAdjust, 0)
                 ' The coarse scale is rebuilt from perc_Ri_start every stage rather than
                 ' compounded. Because fixed_nP is at least 10, stage^(1/fixed_nP) grows slowly.
                 ' For example, with AUTO_SearchFraction 0.1 and adjust 1 at stage 100:
-                ' 3*exp(-0.1*1.585) = 2.56. An adjust above 2 makes decayRate negative, so the
-                ' scale grows.
+                ' 3*exp(-0.1*1.585) = 2.56. An adjust of 2 or more gives decayRate 0, so the
+                ' scales stop decaying but do not grow.
                 CoarseMovementScale = perc_Ri_start * Math.Exp(-decayRate * Math.Pow(stage, 1.0 / fixed_nP))
                 ' The temperature compounds from stage to stage. The 1e-6 floor keeps the division
                 ' in the acceptance probability finite.
@@ -513,6 +513,10 @@ Partial Module MOD_SlopeActivePassive
                 If FX < 0 Then FX = 0
                 ThrustIsCalculated = True
 
+                'Evaluate the best surface again so this instance holds its state before copying
+                EvaluateActiveForce(MyN, DS, tempUserCode, MyB, MySoils, SL, BestSG,
+                                    Windex, UserSoilCase1, Xground, Zground, UseSlopeCodeB, y3Dmin, y3Dmax,
+                                    OptUseEQK, MyPasssiveGeo, DR_Even, AllowTraceMessges, ActivePostproessingPercent, P3)
                 Copy(Me, SF)
 
                 TXTA = "Stage " & MyN & ": " & "Adaptive SA Active Force Search completed!" & vbCrLf _
