@@ -123,10 +123,10 @@ Partial Module MOD_SlopeActivePassive
                                                         FixedPoint, AUTO_MaxHorzMove, Windex, UserSoilCase1, Xground, Zground, DS.UseCustomLineMode, DS.Staging(0).S(MyN).CustomSlopeSurface(0), UseSlopeCodeB, y3Dmin, y3Dmax, OptUseEQK, _
                                                         False, False, 0.0, 0.0, 0.0, OptUseTopo, True, Is3D, Width3D, UseSVE3DLimit, SVE3Dmax, mySide, IncludeNailsInRes, P3)
 
-                ValueBest_PA = iFORCE
                 ' Only a numeric force makes the custom surface the starting point; otherwise the
                 ' grid search below runs.
-                If (Not Double.IsNaN(ValueBest_PA)) Then
+                If (Not Double.IsNaN(iFORCE)) Then
+                    ValueBest_PA = iFORCE
                     ValueCurrent_PA = ValueBest_PA
                     ValueOLD_PA = ValueBest_PA
 
@@ -348,7 +348,7 @@ Partial Module MOD_SlopeActivePassive
                         pointIndex = Math.Max(pointStart, Math.Min(pointEnd, pointIndex))
 
                         ' Update attempt counter for this point
-                        If (pointIndex <= nPoints) Then
+                        If (pointIndex <= pointAttemptCount.GetUpperBound(0)) Then
                             pointAttemptCount(pointIndex) += 1
                         End If
 
@@ -450,7 +450,7 @@ Partial Module MOD_SlopeActivePassive
                             If (ValueNew_PA < ValueCurrent_PA) Then
                                 acceptMove = True
                                 ' Point-based success tracking
-                                If (pointIndex <= nPoints) Then
+                                If (pointIndex <= pointSuccessCount.GetUpperBound(0)) Then
                                     ' A point is credited only for a strict improvement, not for
                                     ' an uphill acceptance.
                                     pointSuccessCount(pointIndex) = pointSuccessCount(pointIndex) + 1
@@ -524,7 +524,7 @@ Partial Module MOD_SlopeActivePassive
                 End If
 
                 ' Logarithmic cooling schedule with convergence factor
-                Dim coolingFactor As Double = MaxIT * (2.0 - AdaptiveScale)  ' Faster cooling when less solution improvement
+                Dim coolingFactor As Double = MaxIT * Math.Max(2.0 - AdaptiveScale, 0.0)  ' Faster cooling when less solution improvement
                 ' The step is recomputed from INIT_STEP every time, while baseTempParam on the
                 ' next line builds on its own previous value.
                 baseStepSize = INIT_STEP * Math.Exp(-coolingFactor * (Iter ^ (1.0 / NS)))
@@ -558,6 +558,8 @@ Partial Module MOD_SlopeActivePassive
 
                 ThrustIsCalculated = True
 
+                ' Evaluate the best surface again so this instance holds its state before copying
+                EvaluatePassiveForce(MyN, DS, tempUserCode, MyB, MySoils, SL, SurfaceLine_temp1, Windex, UserSoilCase1, Xground, Zground, UseSlopeCodeB, y3Dmin, y3Dmax, OptUseEQK, RS, MIN_STEP, OptUseTopo, mySide, P3)
                 ' Copy best surface to the slip surface
                 Call Me.Copy(Me, SF)
                 Call Me.CopySlices(Me, SF)
