@@ -312,6 +312,9 @@ Partial Module MOD_SlopeActivePassive
 
                 ' Initialize PSO parameters
                 InitializeEarthPressurePSOParameters()
+                ' Active search maximizes, so it always starts from the lower bound
+                MyForcePSOStats.GlobalBestForce = -10000000
+                GlobalBestForce = MyForcePSOStats.GlobalBestForce
 
                 ' Show initialization message
                 Texted = "Stage " & CStr(MyN) & ": Initializing PSO for Active Force Search (Maximization)"
@@ -577,6 +580,9 @@ Partial Module MOD_SlopeActivePassive
 
                 ' Initialize PSO parameters
                 InitializeEarthPressurePSOParameters()
+                ' Passive search minimizes, so it always starts from the upper bound
+                MyForcePSOStats.GlobalBestForce = 10000000
+                GlobalBestForce = MyForcePSOStats.GlobalBestForce
 
                 ' Only a positive MyRS_Side counts as the right side. Zero and negative values are
                 ' both treated as the left side.
