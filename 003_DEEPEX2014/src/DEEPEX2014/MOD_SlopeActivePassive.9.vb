@@ -180,6 +180,7 @@ Partial Module MOD_SlopeActivePassive
                 ' Find the segment containing the x coordinate
                 For i As Integer = 0 To Xground.Length - 2
                     If x >= Xground(i) AndAlso x <= Xground(i + 1) Then
+                        If Xground(i + 1) = Xground(i) Then Return Zground(i)
                         ' Linear interpolation
                         Dim t As Double = (x - Xground(i)) / (Xground(i + 1) - Xground(i))
                         Return Zground(i) + t * (Zground(i + 1) - Zground(i))
