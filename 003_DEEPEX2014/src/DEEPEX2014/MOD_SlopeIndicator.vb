@@ -120,12 +120,12 @@ Module MOD_SlopeIndicator
                     For n1 = 0 To lastNR
                         ' find if we already have this reading at n1, if not create it
                         n2 = n1
-                        ' When the reading already exists, the row whose first column equals its
+                        ' When the reading already exists, the row whose second column equals its
                         ' stored DataBasePointer is used; otherwise the row at the same index.
                         If MyIn.DatabasePointer > 0 And Not MyIn.Readings(n1) Is Nothing Then
                             Dim n5 As Integer = readingRows.GetUpperBound(0)
                             For n4 = 0 To n5
-                                Dim pointer As Integer = readingRows(n4).Item(0).ToString
+                                Dim pointer As Integer = readingRows(n4).Item(1).ToString
                                 If pointer = MyIn.Readings(n1).DataBasePointer Then
                                     n2 = n4
                                     Exit For
@@ -147,7 +147,7 @@ Module MOD_SlopeIndicator
                         Dim ds() As String = aRow.Item(2).ToString.Split(" ")
                         MyIn.Readings(n1).aDate = ds(0)
                         ds = aRow.Item(3).ToString.Split(" ")
-                        MyIn.Readings(n1).aTime = ds(1)
+                        MyIn.Readings(n1).aTime = ds(1) & " " & ds(2)
                         Dim teststring As String = MyIn.Readings(n1).aDate & " " & ds(1) & " " & ds(2)
                         GetDateTimeFromAnyCulture(teststring, MyIn.Readings(n1).MyDate)
                         MyIn.Readings(n1).ProbeConstant = aRow.Item(10).ToString
@@ -182,7 +182,7 @@ nextstep:
                             ds = aRow.Item(2).ToString.Split(" ")
                             MyIn.Readings(n1).aDate = ds(0)
                             ds = aRow.Item(3).ToString.Split(" ")
-                            MyIn.Readings(n1).aTime = ds(1)
+                            MyIn.Readings(n1).aTime = ds(1) & " " & ds(2)
                             teststring = MyIn.Readings(n1).aDate & " " & ds(1) & " " & ds(2)
                             GetDateTimeFromAnyCulture(teststring, MyIn.Readings(n1).MyDate)
                             MyIn.Readings(n1).ProbeConstant = aRow.Item(10).ToString
@@ -398,7 +398,7 @@ nextstep:
             Dim outName As String = RootFolder & name
             ' Skipped when the source already is the target; otherwise the delete below would
             ' remove the source before the copy.
-            If sourceFile <> outName Then
+            If Not String.Equals(sourceFile, outName, StringComparison.OrdinalIgnoreCase) Then
 
                 If My.Computer.FileSystem.FileExists(outName) Then
                     My.Computer.FileSystem.DeleteFile(outName)
