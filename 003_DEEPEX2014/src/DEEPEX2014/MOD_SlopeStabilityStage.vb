@@ -112,16 +112,16 @@ Public Module MOD_SlopeStabilityStage
         'list edits to stages
         Shared Sub DeleteStage(ByRef MyN As Integer, ByRef L As List(Of SlopeStabilityStageAssumptions))
             If L Is Nothing Then Exit Sub
-            For Each M As SlopeStabilityStageAssumptions In L
-                If M.StageNumber > MyN Then
-                    M.StageNumber = M.StageNumber - 1
-                End If
-            Next 'subtract 1 from everything above the deleted stage
             ' Walking backwards keeps RemoveAt from shifting entries that have not been visited
             ' yet.
             For i = (L.Count - 1) To 0 Step -1 'remove all settings at the deleted stage
                 If L(i).StageNumber = MyN Then L.RemoveAt(i)
             Next
+            For Each M As SlopeStabilityStageAssumptions In L
+                If M.StageNumber > MyN Then
+                    M.StageNumber = M.StageNumber - 1
+                End If
+            Next 'subtract 1 from everything above the deleted stage
         End Sub
         ''' <summary>
         ''' Entries at MyN move up to MyN + 1, so stage MyN is left with no entry until one is
