@@ -49,6 +49,7 @@ Partial Module MOD_SlopeStabl
             Mystring = "(" & CStr(Math.Round(SL.BL_PT2.X, 3)) & ", " & CStr(Math.Round(SL.BL_PT2.Y, 3)) & ")"
             g.DrawString(Mystring, MyFont, Brushes.Black, x2 + 5, y2 + 5)
         End If
+        mypen.Dispose()
     End Sub
 
     Public Sub DrawCustomSlopeSurfaces(ByRef g As Graphics, ByRef DS As DesignSection, ByRef MyN As Integer, ByRef MyG As GraphSetting, MyI As ProjectInformation, Xo As Integer, Yo As Integer)
@@ -72,6 +73,7 @@ Partial Module MOD_SlopeStabl
         For i = 0 To xmax
             DS.Staging(0).S(MyN).CustomSlopeSurface(i).Draw(g, Xo, Yo, MyG, mypen)
         Next
+        mypen.Dispose()
         '
     End Sub
 
@@ -86,6 +88,7 @@ Partial Module MOD_SlopeStabl
         Dim mypen = New Pen(Color.OrangeRed, 1)
         mypen.DashStyle = Drawing2D.DashStyle.DashDot
         DS.Staging(0).S(MyN).SlopeAutoSearchStart.Draw(g, Xo, Yo, MyG, mypen)
+        mypen.Dispose()
     End Sub
 
     Public Sub DrawSlopeCriticalAssumptions(ByRef g As Graphics, ByRef SLP As SlopePoint, ByRef SL As SlopeSearch, ByRef SF As SlidingSurface, ByRef DS As DesignSection, ByRef Windex As Integer, ByRef MyG As GraphSetting, ByRef MyFont As Font, ByRef Xo As Integer, ByRef Yo As Integer, ByRef MyN As Integer)  'ver 8545
@@ -172,6 +175,7 @@ Partial Module MOD_SlopeStabl
         DrawSlopeCriticalAssumptionsBase(g, SLP, SL, SF, MyG, MyFont, endcoord, topcoord, DS, MyN)
         '
 L1:
+        If mypen IsNot Nothing Then mypen.Dispose()
     End Sub
 
     Public Sub DrawSlopeCriticalAssumptionsBase(ByRef g As Graphics, ByRef SLP As SlopePoint, ByRef SS As SlopeSearch, ByRef SF As SlidingSurface, MyG As GraphSetting, ByRef MyFont As Font, ByRef MyX As Integer, ByRef MyY As Integer, ByRef DS As DesignSection, ByRef MyN As Integer)
@@ -493,7 +497,9 @@ L1:
         Dim l As Integer
         '
         Dim Ntot As Integer = DS.GetNumberOfStages
-        DS.Staging(0).S(i).CustomSlopeSurface.Clear()
+        For i = 0 To Ntot
+            DS.Staging(0).S(i).CustomSlopeSurface.Clear()
+        Next
         ' Files at version 8.175 or older carry no custom surface block, and n is left unchanged
         ' so the caller resumes at the same place.
         If MyVER <= 8.175 Then Exit Sub
