@@ -429,8 +429,8 @@ ByRef TXT_Up As TextBox, ByRef UserSoilCase1 As Integer, ByRef UseCustomLineMode
                                     DS.Staging(0).S(MyN).SlopeSurfaceIntermediate(SlopeSurfaceIntermediateIndex) = New SurfaceLine
                                     DS.Staging(0).S(MyN).SlopeSurfaceIntermediate(SlopeSurfaceIntermediateIndex).ResetPropertyNamesIndexST(0)
                                     DS.Staging(0).S(MyN).SlopeSurfaceIntermediate(SlopeSurfaceIntermediateIndex).Property1(0) = -1
-                                    DS.Staging(0).S(MyN).SlopeSurfaceIntermediate(SlopeSurfaceIntermediateIndex).Property2(0) = Xe
-                                    DS.Staging(0).S(MyN).SlopeSurfaceIntermediate(SlopeSurfaceIntermediateIndex).Property3(0) = Ye
+                                    DS.Staging(0).S(MyN).SlopeSurfaceIntermediate(SlopeSurfaceIntermediateIndex).Property2(0) = SLPm.X
+                                    DS.Staging(0).S(MyN).SlopeSurfaceIntermediate(SlopeSurfaceIntermediateIndex).Property3(0) = SLPm.Y
                                     DS.Staging(0).S(MyN).SlopeSurfaceIntermediate(SlopeSurfaceIntermediateIndex).MyName = "Slope search surface, Wedge xWL= " & Math.Round(BLK1.X, 3) & ", zWL= " & Math.Round(BLK1.Y, 3) & ", xWR= " & Math.Round(BLK2.X, 3) & ", zWR= " & Math.Round(BLK2.Y, 3)
                                 End If
                                 Me.BLK1 = BLK1
