@@ -152,8 +152,8 @@ Partial Module MOD_SlopeStabl
             SLP(I, J).Y = yc
             SLP(I, J).FSrotExists = False
             'allow users to store intermediate data for the custom slope surfaces if needed
+            IntermedN = DS.Staging(0).S(MyN).CustomSlopeSurface.Count - 1
             If DS.Staging(0).S(MyN).OptionStoreIntermediateSlopes = True Then
-                IntermedN = DS.Staging(0).S(MyN).CustomSlopeSurface.Count - 1
                 ReDim DS.Staging(0).S(MyN).SlopeSurfaceIntermediate(IntermedN)
             End If
             Iinter = -1
@@ -210,7 +210,7 @@ Partial Module MOD_SlopeStabl
                             ErrStr = "Stage " & CStr(MyN) & ": Slope Stability => "
                             NXslices = Slices.GetUpperBound(0)
 
-                            ErrStr = "Wedge XL= " & CStr(Math.Round(Slices(0).Xs1, 3)) & ", ZL= " & CStr(Math.Round(Slices(0).ZT1, 3)) & " and XR= " & CStr(Math.Round(Slices(NXslices).Xs2, 3)) & ", ZR= " & CStr(Math.Round(Slices(NXslices).ZT2, 3))
+                            ErrStr = ErrStr & "Wedge XL= " & CStr(Math.Round(Slices(0).Xs1, 3)) & ", ZL= " & CStr(Math.Round(Slices(0).ZT1, 3)) & " and XR= " & CStr(Math.Round(Slices(NXslices).Xs2, 3)) & ", ZR= " & CStr(Math.Round(Slices(NXslices).ZT2, 3))
                             ErrStr = ErrStr & ", FS= " & CStr(Math.Round(FScrit, 3)) & vbCrLf
 
                             Calc_Message = ErrStr
