@@ -171,7 +171,7 @@ Partial Module MOD_SlopeStabl
                 Dim SlopeVerified As Integer = AnalyzeSlopeStabilityCase(MyN, DS, tempUserCode, DR_Side, MyB, MySoils, SL, ZERO_Pt, SlopeResult, Windex, UserSoilCase1, Xground, Zground, UseCustomLineMode, Result3L, Result3R, sectionAreaActive, sectionAreaPassive, PerpSurfTemp, UseSlopeCodeB, y3Dmin, y3Dmax, 1.0, Soft, Velocity, accel, True, MyScratch, OptRecordScratch, P3.WallSections, P3)
 
                 If SlopeVerified < 0 Then
-                    ' Do nothing
+                    FSrotExists = False ' surface is bad
                     SlopeVerified = SlopeVerified ' two places in a row to break on
                 End If
 
@@ -412,6 +412,9 @@ FoundGoodStartLine:
                         If SlopeVerified1 Then
                             ' now I can get into the function to analyze.
                             Dim SlopeVerified As Integer = AnalyzeSlopeStabilityCase(MyN, DS, tempUserCode, DR_Side, MyB, MySoils, SL, ZERO_Pt, SlopeResult, Windex, UserSoilCase1, Xground, Zground, UseCustomLineMode, Result3L, Result3R, sectionAreaActive, sectionAreaPassive, newbasesurface, UseSlopeCodeB, y3Dmin, y3Dmax, 1.0, Soft, Velocity, accel, True, MyScratch, OptRecordScratch, P3.WallSections, P3)
+                            If SlopeVerified < 0 Then
+                                FSrotExists = False ' surface is bad
+                            End If
                             If FSrotExists Then
                                 ' An exploration surface is taken only when its FS exists, its
                                 ' base slices pass the tolerance check and its FS is strictly
