@@ -736,7 +736,7 @@ CalculateInitialSurface:
 			Next
 
 			' SF may not end above the FS held on entry. If the last analysis produced no FS, the
-			' entry surface is put back and marked as valid.
+			' lower of the best and the entry surface is kept and marked as valid.
 			If BestFoundOnceLast Then
 				If FSrotExists Then
 					If SF.FSrot > StartFS Then
@@ -749,10 +749,14 @@ CalculateInitialSurface:
 					End If
 
 				Else
-					' assume that the first force given is the best one
-					tempFS.CopyTo(SF)
-					tempFS.CopySlicesTo(SF)
-					FSrot = StartFS
+					' assume that the first force given is the best one, unless the search found a lower one
+					If BestFS1 >= StartFS Then
+						tempFS.CopyTo(SF)
+						tempFS.CopySlicesTo(SF)
+					End If
+					SF.CopyTo(Me)
+					SF.CopySlicesTo(Me)
+					FSrot = Math.Min(BestFS1, StartFS)
 					FSrotExists = True
 				End If
 			End If
