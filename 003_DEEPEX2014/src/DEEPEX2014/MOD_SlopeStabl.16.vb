@@ -321,8 +321,8 @@ MovePoint:
                 End Try
             Next
 
-            ' If the search ends worse than the initial surface, or with no FS at all, the initial
-            ' surface and FS are put back.
+            ' If the search ends worse than the initial surface, or with no FS and no improvement
+            ' found, the initial surface and FS are put back.
             If HasInitial Then
                 If FSrotExists Then
                     If SF.FSrot > InitialFS Then
@@ -331,9 +331,13 @@ MovePoint:
                         InitialSurface.CopySlicesTo(SF)
                     End If
                 Else
-                    InitialSurface.CopyTo(SF)
-                    InitialSurface.CopySlicesTo(SF)
-                    FSrot = InitialFS
+                    If BestFS >= InitialFS Then
+                        InitialSurface.CopyTo(SF)
+                        InitialSurface.CopySlicesTo(SF)
+                    End If
+                    SF.CopyTo(Me)
+                    SF.CopySlicesTo(Me)
+                    FSrot = Min(BestFS, InitialFS)
                     FSrotExists = True
                 End If
             End If
