@@ -148,7 +148,7 @@ Namespace DEEPEX2014
                         ' try the user sliding surface
                         LL = AnalyzeSlopeStabilityCase(MyN, DS, tempUserCode, DR_Side, MyB, MySoils, SL, SL1_SLP, t, Windex, UserSoilCase1, Xground, Zground, UseCustomLineMode, XL0, XR0, A_act, A_pas, AutoSurfaceAnalysisSet.CustomSL1, UseSlopeCodeB, y3Dmin, y3Dmax, 1, OptWindowIsClosing, Rot1_PtL, IsOKsurface, True, MyScratch, OptRecordScratch, P3.WallSections, P3)
                         If LL < 0 Then
-                            LL = LL
+                            Me.FSrotExists = False ' surface is bad
                         End If
                         If Me.FSrotExists Then
                             BestRot = FSrot
@@ -164,10 +164,8 @@ Namespace DEEPEX2014
                             Calc_Message = msg
                             InitialTotalResist = FSrot
                             Update_TXTbox(TXT_Up, msg)
-                            ' When the user start surface gives a factor of safety, the function
-                            ' returns False at once and leaves MySETS as passed in. The sweep, the
-                            ' refinement and the set preparation below do not run.
-                            Return False
+                            ' When the user start surface gives a factor of safety, the search
+                            ' below starts from it and keeps it unless a lower one is found.
                         Else
 
                         End If
@@ -448,8 +446,9 @@ Namespace DEEPEX2014
                     End If
 
                     ' In the sweep branch FSrotExists is set only by refinement, so when no
-                    ' refinement is accepted the initial best surface is restored here.
-                    If Not FSrotExists And AutoSetExists Then
+                    ' refinement is accepted the initial best surface is restored here. The steep
+                    ' ground branch runs no refinement, so its best surface is always restored.
+                    If (Not FSrotExists Or useSurfaceFollowingSearch) And AutoSetExists Then
                         AutoSurfaceAnalysisSet.CustomSLINIT.Copy(AutoSurfaceAnalysisSet.CustomSLINIT, AutoSurfaceAnalysisSet.CustomSL1)
                         FSrotExists = True
                     End If
