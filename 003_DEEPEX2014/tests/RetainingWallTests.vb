@@ -41,6 +41,24 @@ Public Class RetainingWallTests
     End Sub
 
     <Fact>
+    Public Sub WaveUpliftRunsAcrossTheBaseOfAWallAwayFromTheOrigin()
+        ' A wall 4 wide from x 10, its base sloping from (10, 0) to (14, -1); wave uplift 20 at the
+        ' left edge and 10 at the right: 15 under the middle (x 12) and 10 at the right end.
+        Dim R As New MOD_RT_WALL.RT_Wall With {.B = 4, .x = {10.0, 14.0}, .y = {0.0, -1.0}}
+        ReDim R.RL(0)
+        R.RL(0).xp = {10.0, 12.0, 14.0} : R.RL(0).yp = {0.0, -0.5, -1.0}
+        R.RL(0).IsAtBot = {True, True, True} : R.RL(0).xDir = {0, 0, 0}
+        R.RL(0).uWave = New Double(2, 0) {}
+        Dim W As New MOD_WallResults.WallResults
+        W.RES.EL = {0.0, -1.0}
+        W.uWaveL = New Double(1, 0) {} : W.uWaveR = New Double(1, 0) {}
+        W.pu_wave_baseL = {20.0} : W.pu_wave_baseR = {10.0}
+        R.SetWavePressures(W, 0, New MOD_StageClass.Stage, Nothing)
+        Assert.Equal(15.0, R.RL(0).uWave(1, 0), 9)
+        Assert.Equal(10.0, R.RL(0).uWave(2, 0), 9)
+    End Sub
+
+    <Fact>
     Public Sub HeelTableOfAllWallsKeepsTheWallsAfterACantileverHeelWall()
         ' Two retaining walls: a cantilever-heel wall, then a wall with heel moments 3 and -8 in
         ' its two stages. The table of all walls still holds the second wall: |-8| = 8.
