@@ -554,6 +554,8 @@ Partial Module MOD_ResultsFile
                     e = e + "STAGES: " & Ncols
                 End If
 
+                PrintLine(nFile, e)
+                e = ""
                 Exit Sub
             End Try
             PrintLine(nFile, e)
