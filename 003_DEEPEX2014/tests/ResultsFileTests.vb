@@ -63,6 +63,19 @@ Public Class ResultsFileTests
     End Sub
 
     <Fact>
+    Public Sub WallWithoutResultsStillWritesItsHeader()
+        ' A wall whose result table was never made: the reader expects the line "-1<tab>-1".
+        Dim path As String = IO.Path.GetTempFileName()
+        Dim RF As New MOD_ResultsFile.ResultsFile
+        Try
+            WithFile(path, OpenMode.Output, Sub(nf) RF.WriteWallResults(New MOD_WallResults.WallResults, "", 30.0, vbTab, Nothing, 0, nf, 0, Nothing, Nothing))
+            Assert.Equal({"-1" & vbTab & "-1"}, IO.File.ReadAllLines(path))
+        Finally
+            IO.File.Delete(path)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ProjectWithoutSlabSectionsWritesNoSlabEnvelope()
         ' No slab sections at all: the count line reads -1, so the reader takes none.
         Dim e As String = ""
