@@ -165,9 +165,8 @@ Module MOD_SensorConnectorDS_Drawing
                         IONES.Add(0)
 
                         For Each i As Integer In IONES
-                            Dim TextTage2 As Boolean = TextTage
+                            Dim TextTage2 As Boolean = False
                             Dim MyCurves As List(Of GraphCurve) = SensorGraphGenerator.GenerateThermalStringVsDateGraphs(mySS, i, TextTage2)
-                            TextTage = TextTage2
                             If MyCurves IsNot Nothing Then
                                 For Each Crv As GraphCurve In MyCurves
                                     sl.MyGraph.Curves.Add(Crv)
@@ -444,7 +443,7 @@ Module MOD_SensorConnectorDS_Drawing
             g1.Clear(Color.White)
             g1.DrawImage(iiA, 0, 0)
             g1.DrawRectangle(Pens.Violet, 0, 0, WidthI, HeightI)
-            g1.Dispose() : iiA.Dispose()
+            g1.Dispose() : iiA.Dispose() : M1.Dispose()
             Return bmp2
         End Function
 
@@ -571,7 +570,7 @@ Module MOD_SensorConnectorDS_Drawing
             g1.Clear(Color.White)
             g1.DrawImage(iiA, 0, 0)
             g1.DrawRectangle(Pens.Violet, 0, 0, WidthI, HeightI)
-            g1.Dispose() : iiA.Dispose()
+            g1.Dispose() : iiA.Dispose() : M1.Dispose()
             Return bmp2
         End Function
 
