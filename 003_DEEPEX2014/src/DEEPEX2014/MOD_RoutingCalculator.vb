@@ -479,7 +479,7 @@ Public Module MOD_RoutingCalculator
                 If s.IsExisting Then
                     poi.ExistingType = 0 'mark as existing
                 Else
-                    s.IsExisting = True
+                    poi.ExistingType = 1
                 End If
 
             Next
@@ -821,7 +821,7 @@ Public Module MOD_RoutingCalculator
                 ' With WalkSpeed per minute the time is then in minutes. Example: 1200 m gives 1.2
                 ' / 0.08 = 15.
                 Dim dist As Double = Node_DistancePlan(o.MapRef.PT, L(indx).PT)
-                If Project3D.GeneralInfo.UnitSystem > 1 Then
+                If P3.GeneralInfo.UnitSystem <> 1 Then
                     dist *= 0.001
                 Else
                     dist *= 0.0001893939393939394
@@ -959,6 +959,7 @@ Public Module MOD_RoutingCalculator
                     seg.PT.Add(pathnode(k).Clone)
                 Next
                 seg.L = Lseg
+                seg.IsCurve = IsCurve
                 OUT.Add(seg)
             Next
 
@@ -1264,7 +1265,7 @@ Public Module MOD_RoutingCalculator
             For j = 1 To jListCount
                 If Not OUT(j).iSEG = OUT(j - 1).iSEG Then
                     If OUT(j).vMax < OUT(j - 1).vMax Then
-                        TransitionToGreaterSpeedsBackwards(OUT, j - 1, rp)
+                        TransitionToGreaterSpeedsBackwards(OUT, j, rp)
                     ElseIf OUT(j).vMax > OUT(j - 1).vMax Then
                         TransitionToGreaterSpeedsForward(OUT, j - 1, rp)
                     Else
