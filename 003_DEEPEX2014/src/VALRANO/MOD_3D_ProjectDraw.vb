@@ -110,7 +110,7 @@ Partial Module MOD_3D_ProjectDraw
 
                 ' Find LONG,LAT from X,Y
                 dLong = MapReference.DistanceToLongitudeDifferenceDegrees(P3.MapRef.RefLatitude, FocusPT.X - P3.MapRef.RefX, P3.GeneralInfo)
-                dLat = MapReference.DistanceToLongitudeDifferenceDegrees(P3.MapRef.RefLatitude, FocusPT.Y - P3.MapRef.RefY, P3.GeneralInfo)
+                dLat = MapReference.DistanceToLatitude(FocusPT.Y - P3.MapRef.RefY, P3.GeneralInfo)
                 [LONG] = P3.MapRef.RefLongitude + dLong
                 LAT = P3.MapRef.RefLatitude + dLat
 
