@@ -246,9 +246,7 @@ Partial Module Reports
                             If JointResult.MyXML.MyRow IsNot Nothing Then
 
                                 B.addText(0, "Ring configuration: " & CounterConfig, SECTION_TEXT_FONT)
-                                ' JointResult.RingIndex is used directly as an index into
-                                ' RINGTEMPLATES.
-                                B.addText(0, "Uses ring template: " & P3.TunnelData.RINGTEMPLATES(JointResult.RingIndex).NAME, SECTION_TEXT_FONT)
+                                B.addText(0, "Uses ring template: " & TunnelRingTemplate.ReturnFromTag(P3.TunnelData.RINGTEMPLATES, JointResult.RingTemplate).NAME, SECTION_TEXT_FONT)
 
                                 'Report return
                                 B.addSubreport(0, InsertXMLresults(JointResult.MyXML))
@@ -341,7 +339,7 @@ Partial Module Reports
                         ' These headings are written before any XML check, so a ring whose gasket
                         ' results all lack XML still gets its configuration and template lines.
                         B.addText(0, "Ring configuration: " & CounterConfig, SECTION_TEXT_FONT)
-                        B.addText(0, "Uses ring template: " & P3.TunnelData.RINGTEMPLATES(JointResult.RingIndex).NAME, SECTION_TEXT_FONT)
+                        B.addText(0, "Uses ring template: " & TunnelRingTemplate.ReturnFromTag(P3.TunnelData.RINGTEMPLATES, JointResult.RingTemplate).NAME, SECTION_TEXT_FONT)
 
                         'for each gasket results
                         For Each GR In JointResult.GasketResults
