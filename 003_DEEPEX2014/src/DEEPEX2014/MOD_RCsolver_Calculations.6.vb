@@ -3,6 +3,9 @@ Partial Module MOD_RCsolver_Calculations
 
     Partial Public Class RCsolver
 
+        ' Adequacy of the last section designed by the EC2 shear routine.
+        Private EC2_SectionAdequateB As Boolean = True
+
         Public Sub Calculate_Shear_Reinforcement_for_Beam(ByRef MyCE As ConcreteElement, ByRef MyXML As MyXML_Result, ByRef MyCode As ConcreteCode, ByRef MyI As ProjectInformation)
 
             Dim TempX As Double = 0.0
@@ -59,7 +62,7 @@ Partial Module MOD_RCsolver_Calculations
             ' Right Edge
             Ned_R = Return_Ned(MyCE, 2)
             Ved_R = Return_VED(MyCE, 2)
-            VEd1_R = Return_VED(MyCE, 2)
+            VEd1_R = Return_VE1(MyCE, 2)
             Med_R = Return_MedZ(MyCE, 2)
 
             Call Calculate_Shear_Reinforcement_for_Beam_Section(MyCE.Sections(2), Calc_progress_S_Beam_Shear_Right, MyI, MyCode, MyXML, GoodSectionB(2), True, Ned_R, Ved_R, VEd1_R, MyCE.Type, Med_R)
@@ -90,7 +93,7 @@ Partial Module MOD_RCsolver_Calculations
                 MyCE.Load_Min(1).Vyy = Med_mid
 
                 ' The centre is designed as bottom reinforcement with VE1 = 0.0.
-                Call Calculate_Shear_Reinforcement_for_Beam_Section(MyCE.Sections(1), Calc_progress_S_Beam_Shear_Middle, MyI, MyCode, MyXML, GoodSectionB(1), False, Ned_mid, Ved_mid, 0.0, MyCE.Type, Med_R)
+                Call Calculate_Shear_Reinforcement_for_Beam_Section(MyCE.Sections(1), Calc_progress_S_Beam_Shear_Middle, MyI, MyCode, MyXML, GoodSectionB(1), False, Ned_mid, Ved_mid, 0.0, MyCE.Type, Return_MedZ(MyCE, 1))
 
 
 
@@ -209,9 +212,8 @@ Partial Module MOD_RCsolver_Calculations
                 Call Calculate_Shear_Reinforcement_for_Beam_Section_ACI(MyCE, TempS, MyI, MyCode, SectionIsAdequateForShearB, MyXML, False, VED, VE1, Naxial, Mu, VED)
             ElseIf MyCode.IsEC2() = True Then
                 Call Calculate_Shear_Reinforcement_for_Beam_Section_EC2(MyCE, TempS, MyI, MyCode, MyXML, IsTopReinforcement, Naxial, VED, VE1, ElementType)
-                ' The EC2 routine returns no adequacy flag, so the section is counted as adequate
-                ' here.
-                SectionIsAdequateForShearB = True
+                ' The EC2 routine reports its adequacy through EC2_SectionAdequateB.
+                SectionIsAdequateForShearB = EC2_SectionAdequateB
             ElseIf MyCode.IsAS3600() = True Then
                 ' The AS3600 routine takes bottom reinforcement as the opposite of
                 ' IsTopReinforcement.
@@ -227,6 +229,7 @@ Partial Module MOD_RCsolver_Calculations
             Dim Length_Dia_Factor_smaller, Length_Dia_Factor_larger As Double
 
             Dim IsSectionAdequateForShearB, IsReinfAdequateForShearB As Boolean
+            EC2_SectionAdequateB = True
 
             TempCRDC = Return_CRDC(MyCode.gConc, TempS, MyI, MyXML)
             TempK01 = Return_k_shear_beams(MyCE, TempS, MyI, MyXML)
@@ -262,6 +265,7 @@ Partial Module MOD_RCsolver_Calculations
                 ' Strut crushing is checked against VE1, while VE2 decided whether reinforcement
                 ' is needed.
                 Call Is_Shear_reinf_needed(VE1, TempVRdMax, TempS, IsSectionAdequateForShearB, False, MyXML)
+                EC2_SectionAdequateB = IsSectionAdequateForShearB
 
                 ' Determine Asw
                 '===================
