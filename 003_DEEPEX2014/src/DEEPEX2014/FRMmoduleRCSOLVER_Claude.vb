@@ -331,10 +331,9 @@ Public Partial Class RCsolver
             End If
 
         Else
-            ' myVal is True whenever the demand exceeds the capacity, just as in the branch above;
-            ' only the report wording differs. In this branch the XML rows depend on
-            ' Version_Show_Equations, while the branch above always writes them.
-            If Math.Abs(Vdeveloped) > Vcapacity Then
+            ' myVal is True when the capacity is not exceeded (check satisfied). In this branch the
+            ' XML rows depend on Version_Show_Equations, while the branch above always writes them.
+            If Math.Abs(Vdeveloped) <= Vcapacity Then
                 myVal = True
                 TempS = TempS & "Check satisfied" & vbNewLine
                 If Version_Show_Equations = True Then
