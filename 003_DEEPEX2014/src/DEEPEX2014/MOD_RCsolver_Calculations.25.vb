@@ -38,7 +38,7 @@ Partial Module MOD_RCsolver_Calculations
             ' UnitSystem 1 factor must bring H into the unit of that limit.
             Dim DepthCorrected As Double = CE.H * MyI.ConvDX
             If MyI.UnitSystem = 1 Then DepthCorrected = DepthCorrected * 0.328
-            If MinDvLimited < DepthCorrected Then
+            If DepthCorrected < MinDvLimited Then
                 MyXML.Add_SimpleText("Section depth is smaller than 750mm shear reinforcement only required if Vc is exceeded.")
                 ' This is the resultant of both shear components, e.g. Vx = 3 and Vy = 4 give Vfu
                 ' = 5.
@@ -46,7 +46,7 @@ Partial Module MOD_RCsolver_Calculations
                 MyXML.Add_SimpleEqual("V", "fu", CStr(Math.Round(Vfu, 3)), MyI.UnitF)
                 ' Setting AvMin to zero here means the later Asw < AvMin check can never zero the
                 ' capacity when the resultant shear is below Vc.
-                If Math.Abs(Vfu) < Vc Then
+                If Math.Abs(Vfu) < VcActual Then
                     AvMin = 0
                     MyXML.Add_SimpleText("Vfu smaller than Vc, min shear reinforcement not required")
                 Else
@@ -122,12 +122,12 @@ Partial Module MOD_RCsolver_Calculations
                 Dim Vc_ac2 As Double = Avc * Vc2 * CC.Fv * MyI.ConvFY
                 MyXML.Add_TwoParameterMultiply("V", "c2", GREEK_PHI & "A", "c", "f", "vc2", CStr(Math.Round(Vc_ac2, 2)), MyI.UnitF)
 
-                Dim Vc2_Vc_ac2 As Double = Vc + Vc_ac2
+                Dim Vc2_Vc_ac2 As Double = VcActual + Vc_ac2
                 MyXML.Add_TwoParameterAdd("V", "u.max", GREEK_PHI & "V", "c", "V", "c2", CStr(Math.Round(Vc2_Vc_ac2, MyI.RoundF + 1)), MyI.UnitF)
 
                 Vcap = Vsv + VcActual
                 MyXML.Add_TwoParameterAdd(GREEK_PHI & "V", "n.x", GREEK_PHI & " V", "r.st", GREEK_PHI & " V", "c", CStr(Math.Round(Vcap, MyI.RoundF)), MyI.UnitF)
-                ' The capacity is capped at Vc plus Vc_ac2, whichever branch produced it.
+                ' The capacity is capped at VcActual plus Vc_ac2, whichever branch produced it.
                 If Vcap > Vc2_Vc_ac2 Then
                     MyXML.Add_SimpleEqual("Shear strength limited by maximum permitted value V", "u.max", CStr(Math.Round(Vc2_Vc_ac2, MyI.RoundF)), MyI.UnitF)
                     Vcap = Vc2_Vc_ac2
@@ -200,7 +200,7 @@ Partial Module MOD_RCsolver_Calculations
             MyXML.Add_TwoParameterMultiply(GREEK_PHI & "V", "s", CStr(Math.Round(fv3, 3)), "", "V", "s", CStr(Math.Round(Vscirc, 3)), "k")
             fc_unit = Return_FcToKsi(sl1.Fc, MyI)
             ' STEP 16 Vs cannot exceed 4sqr(f'c)Av
-            Vs1_max = 4 * Math.Sqrt(sl1.Fc * 1000) * Av_perimeter / 1000
+            Vs1_max = 4 * Math.Sqrt(fc_unit * 1000) * Av_perimeter / 1000
             ' Vs1_max is first worked out in the base unit system and is scaled by the force ratio
             ' only when UnitSystem is above 1.
             If MyI.UnitSystem > 1 Then Vs1_max = Vs1_max * (UnitConvert(0).F / UnitConvert(MyI.UnitSystem - 1).F)
@@ -215,10 +215,10 @@ Partial Module MOD_RCsolver_Calculations
                 MyXML.Add_SimpleText("Shear capacity strength set to zero.")
                 OUTtext = OUTtext & "Shear reinf greater than upper limit" & vbCrLf
             Else
-                Vr_circol = Vscirc + Vc
+                Vr_circol = Vscirc + phi_vc
                 ' Spacing limits are checked only when the applied shear exceeds half of Vc.
                 ' Otherwise any spacing is accepted.
-                If Math.Abs(Vu) > Vc / 2 Then
+                If Math.Abs(Vu) > phi_vc / 2 Then
                     MyXML.Add_SimpleText("Applied shear force Vu=" & CStr(Math.Round(Vu, 3)) & "k exceeds half of concrete strength 0.5Vc")
 
                     ' Both limits are given in the base unit system and are scaled by the length
@@ -230,7 +230,7 @@ Partial Module MOD_RCsolver_Calculations
                         UpperSLimitIN = UpperSLimitIN * (UnitConvert(0).D / UnitConvert(MyI.UnitSystem - 1).D)
                     End If
 
-                    Vs = Math.Abs(Vu) - (Vc / 2)
+                    Vs = Math.Abs(Vu) - (phi_vc / 2)
                     MyXML.Add_TwoParameterSubtract("Required reinforcement strength V", "s.req1", "V", "u", "0.5 " & GREEK_PHI & "V", "c", CStr(Math.Round(Vs, 3)), MyI.UnitF)
                     ' The required steel strength is never taken below 0.05 times the core area.
                     Vs = Math.Max(Vs, 0.05 * Av_perimeter)
@@ -271,11 +271,11 @@ Partial Module MOD_RCsolver_Calculations
                     End If
 
                     V_RebarIsGood = True
-                    Vr_circol = Vscirc + Vc / 2
+                    Vr_circol = Vscirc + phi_vc / 2
                     MyXML.Add_TwoParameterAdd(GREEK_PHI & "V", "n", GREEK_PHI & "V", "s", "0.5 " & GREEK_PHI & "V", "c", CStr(Math.Round(Vr_circol, 3)), MyI.UnitF)
                 Else
                     MyXML.Add_SimpleText("Applied shear force Vu=" & CStr(Math.Round(Vu, 3)) & "k does not exceed half of concrete strength 0.5Vc")
-                    Vr_circol = Vscirc + Vc / 2
+                    Vr_circol = Vscirc + phi_vc / 2
                     V_RebarIsGood = True
                     MyXML.Add_TwoParameterAdd(GREEK_PHI & "V", "n", "V", "s", "0.5 V", "c", CStr(Math.Round(Vr_circol, 3)), MyI.UnitF)
                 End If
@@ -301,7 +301,7 @@ Partial Module MOD_RCsolver_Calculations
                 ' For S = 100 and d = 480, v = 0.104 and Theta is about 5.95 degrees, so sin + cos
                 ' is about 1.098. A spiral adds roughly 10% over straight hoops at that pitch.
                 Theta = Math.Atan((0.5 * S) / d)
-                MyXML.Add_TwoParameterFraction("Spiral reinfocement step v", "", "0.5 S", "v", "d", "", CStr(Math.Round((0.5 * S) / d)), " ")
+                MyXML.Add_TwoParameterFraction("Spiral reinfocement step v", "", "0.5 S", "v", "d", "", CStr(Math.Round((0.5 * S) / d, 3)), " ")
                 MyXML.Add_SimpleEqual(GREEK_THETA, "", "atan(v)", Math.Round((Theta * 180 / Math.PI), 3) & " degrees")
                 Vs = MyI.ConvFY * Av * Fy * (Math.Sin(Theta) + Math.Cos(Theta)) * d / S
                 MyXML.Add_FractionTwoByOne("V", "s", "d A", "v.st", "", "F", "yv", "", "S", "v", "", CStr(Math.Round(Vs, 3)), MyI.UnitF)
@@ -337,7 +337,7 @@ Partial Module MOD_RCsolver_Calculations
             ' The stress is converted back from the UnitSystem 2 basis to the current unit system
             ' before it is returned.
             vr = vr * (UnitConvert(1).fc / UnitConvert(MyI.UnitSystem - 1).fc)
-            MyXML.Add_TwoParameterMultiply("f", "vc", kp, "", "f", "vca", CStr(Math.Round(Sqr_fc, MyI.RoundF + 1)), MyI.UnitFy)
+            MyXML.Add_TwoParameterMultiply("f", "vc", kp, "", "f", "vca", CStr(Math.Round(vr, MyI.RoundF + 1)), MyI.UnitFy)
             Return vr
         End Function
 
