@@ -196,9 +196,7 @@ Partial Module MOD_RCsolver_Calculations
             End If
 
 
-            ' Index 1 is the only section that checks Calc_resulted and prints the
-            ' stirrup-adjusted bar count. Only the other branch assigns As_req, so at index 1 the
-            ' caller's As_req keeps whatever it held before.
+            ' Index 1 is the only section that prints the stirrup-adjusted bar count.
             If Section_index = 1 Then
 
                 As_calc = Return_As_calc(MyCE.Sections(Section_index), TempS, MyI, MyCode, Calc_resulted, MyXML, MyCE.Load_Min(Section_index).Mxx, Code_Unlimited, False)
@@ -215,7 +213,7 @@ Partial Module MOD_RCsolver_Calculations
                     Case MOD_ConcreteCode.ConcreteCode.GENERALTYPE_ACI
 
                         As_temp_min = ACI_BeamMinReinforcement(Selected_As, As_calc, MyCE.Sections(Section_index).Fc, MyCE.Sections(Section_index).Fy, MyCE.Sections(Section_index), MyXML, Code_Unlimited, MyCode, MyI)
-                        If As_temp_min < As_calc Then
+                        If As_temp_min > As_calc Then
                             As_calc = As_temp_min
                         End If
 
@@ -260,6 +258,7 @@ Partial Module MOD_RCsolver_Calculations
                         End If
 
                 End Select
+                As_req = As_calc
 
 
                 ' The report row labels the value in cm² whatever MyI.UnitA is, while the TempS
@@ -296,10 +295,9 @@ Partial Module MOD_RCsolver_Calculations
                         As_temp_min = ACI_BeamMinReinforcement(Selected_As, As_calc, MyCE.Sections(Section_index).Fc, MyCE.Sections(Section_index).Fy, MyCE.Sections(Section_index), MyXML, Code_Unlimited, MyCode, MyI)
 
                         As_calc = Return_As_calc(MyCE.Sections(Section_index), TempS, MyI, MyCode, Calc_resulted, MyXML, MyCE.Load_Min(Section_index).Mxx, Code_Unlimited, False)
-
-                        ' This overrides whatever Return_As_calc set in Calc_resulted, so the end
-                        ' sections always report a result.
+                        If Calc_resulted = False Then Exit Sub
                         Calc_resulted = True
+                        As_max = 0.08 * MyCE.Sections(Section_index).A
 
                         ' The upper bound is applied before the lower one, so the minimum wins
                         ' when it exceeds As_max. For example, As_calc 5, As_max 8 and As_temp_min
