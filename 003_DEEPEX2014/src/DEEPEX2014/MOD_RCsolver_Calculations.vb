@@ -446,7 +446,7 @@ Partial Public Module MOD_RCsolver_Calculations
                 Copy_Slab_Sections(SlabSections(Section_index), MyCE.Sections(i))
                 ' Unlike beams and columns, slab strengths are computed per section from the
                 ' element and index i, not from the table entry's values.
-                MyCE.Sections(i).Fcd = Return_Fcd_Slab(MyCE, i, pgc, pat, pkt)
+                MyCE.Sections(i).Fcd = Return_Fcd_Slab(MyCE, i, pgc, pkt, pat)
                 MyCE.Sections(i).Fyd = Return_Fyd_slab(MyCE, i, Ps, MyXML)
             Next
         End Sub
