@@ -483,9 +483,9 @@ Public Module MOD_Slabs
         i = i + Stemp.Length() + 1 ' END MARKER
 
         ' For files at 11.001 and later, these values are replaced by the Type read further down.
-        If IsRectB Then S.Type = 0
-        If IsTbeamB Then S.Type = 1
-        If IsCustomB Then S.Type = 5
+        If IsRectB Then S.Type = 5
+        If IsTbeamB Then S.Type = 0
+        If IsRectB Then S.Type = 1
 
         Stemp = GetTextToChar(e, i, nStop, DIVS, True)
         S.Ixx = CDbl(Stemp)
