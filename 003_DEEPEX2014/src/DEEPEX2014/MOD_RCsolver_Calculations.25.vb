@@ -200,7 +200,7 @@ Partial Module MOD_RCsolver_Calculations
             MyXML.Add_TwoParameterMultiply(GREEK_PHI & "V", "s", CStr(Math.Round(fv3, 3)), "", "V", "s", CStr(Math.Round(Vscirc, 3)), "k")
             fc_unit = Return_FcToKsi(sl1.Fc, MyI)
             ' STEP 16 Vs cannot exceed 4sqr(f'c)Av
-            Vs1_max = 4 * Math.Sqrt(fc_unit * 1000) * Av_perimeter / 1000
+            Vs1_max = 4 * Math.Sqrt(sl1.Fc * 1000) * Av_perimeter / 1000
             ' Vs1_max is first worked out in the base unit system and is scaled by the force ratio
             ' only when UnitSystem is above 1.
             If MyI.UnitSystem > 1 Then Vs1_max = Vs1_max * (UnitConvert(0).F / UnitConvert(MyI.UnitSystem - 1).F)
