@@ -437,8 +437,9 @@ Partial Module MOD_Seismic
                 fEQIap(Z) = 0.8 * EQavg - EQslope * (MyW.RES.EL(Max_iSur) - MyW.RES.EL(Z))
                 fEQJap(Z) = 0.8 * EQavg - EQslope * (MyW.RES.EL(Max_iSur) - MyW.RES.EL(Z))
             Next Z
+            fEQIap(Max_iSur) = 0
             If iZEXC < Max_iZ Then
-                fEQIap(Max_iSur) = 0
+                fEQJap(iZEXC) = 0
                 For Z = iZEXC + 1 To Max_iZ
                     fEQIap(Z) = 0
                     fEQJap(Z) = 0
