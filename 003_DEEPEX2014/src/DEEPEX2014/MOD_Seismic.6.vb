@@ -261,9 +261,6 @@ Partial Module MOD_Seismic
                     If MyW.SpRI(I).SoilIndex(MyN) <> SOILN Or I = nDRN Then
                         'Record
                         tempECHO = tempECHO & MySpaceS & "* Sample calculation at EL: " & Math.Round(MyW.RES.EL(I), 3) & vbCrLf
-                        ' The sampled node uses the same method as the other nodes, so its Keff
-                        ' matches the value computed just above for that node.
-                        Keff_I(I) = KEFF_R_Machairas_Iskander(F, c, aX, aY, Svt, validKeff, aSUR, MyW.BL(I))
                         EQI_SHI(I) = Svt * Keff_I(I)
                         tempECHO = tempECHO & MySpaceS & "*    Seismic pressure: " & "EQ= Sv.eff x Keffective = " & Math.Round(EQI_SHI(I), 3) & " " & MyI.UnitS & vbCrLf & vbCrLf
                         SOILN = MyW.SpRI(I).SoilIndex(MyN)
