@@ -394,7 +394,10 @@ Partial Module MOD_Seismic
             If MyW.RES.EL(i) < GWT_L_Dum Then
                 FoundVoid = False
                 If ST.WaterIsPluggedLeft Then
-                    If MyW.RES.EL(i) >= SurL Then GoTo ContinueFor_1
+                    If MyW.RES.EL(i) >= SurL Then
+                        tempPressure = 0.0
+                        GoTo ContinueFor_1
+                    End If
                 End If
                 'EQ: Below we need to handle free water pressure.
                 tempPressure = DynamicWaterPressure(EL1, C_ed_n, HL, GWT_L_Dum, MyW.RES.EL(i), ModelFromWaterPressureB, MyW.WpresL(i, MyN))
