@@ -298,16 +298,22 @@ Partial Module MOD_SlopeActivePassive
                         PH = Math.Atan(Math.Abs(Math.Sin(i) / Math.Cos(i)))
                         ' The same argument order applies: wall friction goes into delta, aSUR
                         ' into the ground slope and PH into theta.
-                        delta = PassiveSoilPressureWedge(phi, beta, aSUR, PH, c, svt, u, adhFACTOR, True, 0, True)
-                        emaN = If(emaN < 0, delta, Math.Min(delta, emaN))
+                        ' A plane no steeper than the ground forms no wedge (its Kp is clamped to 0),
+                        ' so it is left out of the least resistance.
+                        If PH > aSUR Then
+                            delta = PassiveSoilPressureWedge(phi, beta, aSUR, PH, c, svt, u, adhFACTOR, True, 0, True)
+                            emaN = If(emaN < 0, delta, Math.Min(delta, emaN))
+                        End If
                     End If
                 Next
             Else
                 For i = Math.Min(AngleA, AngleB) To Math.Max(AngleA, AngleB) Step RAD(1)
                     If Math.Cos(i) < 0 And Math.Sin(i) < -0.05 Then
                         PH = Math.Atan(Math.Abs(Math.Sin(i) / Math.Cos(i)))
-                        delta = PassiveSoilPressureWedge(phi, beta, aSUR, PH, c, svt, u, adhFACTOR, True, 0, True)
-                        emaN = If(emaN < 0, delta, Math.Min(delta, emaN))
+                        If PH > aSUR Then
+                            delta = PassiveSoilPressureWedge(phi, beta, aSUR, PH, c, svt, u, adhFACTOR, True, 0, True)
+                            emaN = If(emaN < 0, delta, Math.Min(delta, emaN))
+                        End If
                     End If
                 Next
             End If
