@@ -125,7 +125,7 @@ Partial Module MOD_3D_ProjectDraw
 
                 MyDX = MapReference.LongitudeToLength(FocusPT.X - P3.MapRef.RefLongitude, P3.GeneralInfo, FocusPT.Y)
 
-                MyDY = MapReference.LongitudeToLength(FocusPT.Y - P3.MapRef.RefLatitude, P3.GeneralInfo, FocusPT.Y)
+                MyDY = MapReference.LatitudeToLength(FocusPT.Y - P3.MapRef.RefLatitude, P3.GeneralInfo)
 
                 ' PointLatLng takes latitude first. FocusPT.Y holds latitude and FocusPT.X holds
                 ' longitude.
