@@ -205,7 +205,6 @@ Partial Module MOD_SegmentalLining
                                 NS.r = Rt.D / 2 + InitialT
                                 P3.TunnelSections.Add(NS)
                                 T.SectionTag = NS.Tag
-                                NEWLININGID = S.LiningId_final
                                 HAS_CHANGED = True
                             End If
                             FOUND_DIAMETER_DIFF = True
