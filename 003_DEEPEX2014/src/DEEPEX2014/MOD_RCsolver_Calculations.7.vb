@@ -405,9 +405,9 @@ Partial Module MOD_RCsolver_Calculations
             Return Omega
         End Function
         ''' <summary>
-        ''' As = ω·Ac·fcd/fyd. No unit factor is needed because fcd/fyd is a ratio of stresses and
-        ''' the units cancel. Example: ω = 0.2, b = 30, h = 50, fcd = 14.17 and fyd = 391.3 give
-        ''' 0.2·1500·14.17/391.3 = 10.86.
+        ''' As = Red_Factor·ω·Ac·fcd/fyd. No unit factor is needed because fcd/fyd is a ratio of
+        ''' stresses and the units cancel. Example: factor 1, ω = 0.2, b = 30, h = 50, fcd = 14.17 and
+        ''' fyd = 391.3 give 0.2·1500·14.17/391.3 = 10.86.
         ''' </summary>
         Public Function Return_As_Rot_Req(ByRef MyCE As ConcreteSection, ByRef omega As Double, ByRef b As Double, ByRef h As Double, _
                                           ByRef fcd As Double, ByRef fyd As Double, ByRef tempS As String, ByRef MyI As ProjectInformation, _
