@@ -3,9 +3,6 @@ Partial Module MOD_RCsolver_Calculations
 
     Partial Public Class RCsolver
 
-        ' Adequacy of the last section designed by the EC2 shear routine.
-        Private EC2_SectionAdequateB As Boolean = True
-
         Public Sub Calculate_Shear_Reinforcement_for_Beam(ByRef MyCE As ConcreteElement, ByRef MyXML As MyXML_Result, ByRef MyCode As ConcreteCode, ByRef MyI As ProjectInformation)
 
             Dim TempX As Double = 0.0
@@ -211,9 +208,7 @@ Partial Module MOD_RCsolver_Calculations
                 ' Vu.
                 Call Calculate_Shear_Reinforcement_for_Beam_Section_ACI(MyCE, TempS, MyI, MyCode, SectionIsAdequateForShearB, MyXML, False, VED, VE1, Naxial, Mu, VED)
             ElseIf MyCode.IsEC2() = True Then
-                Call Calculate_Shear_Reinforcement_for_Beam_Section_EC2(MyCE, TempS, MyI, MyCode, MyXML, IsTopReinforcement, Naxial, VED, VE1, ElementType)
-                ' The EC2 routine reports its adequacy through EC2_SectionAdequateB.
-                SectionIsAdequateForShearB = EC2_SectionAdequateB
+                Call Calculate_Shear_Reinforcement_for_Beam_Section_EC2(MyCE, TempS, MyI, MyCode, MyXML, IsTopReinforcement, Naxial, VED, VE1, ElementType, SectionIsAdequateForShearB)
             ElseIf MyCode.IsAS3600() = True Then
                 ' The AS3600 routine takes bottom reinforcement as the opposite of
                 ' IsTopReinforcement.
@@ -222,14 +217,14 @@ Partial Module MOD_RCsolver_Calculations
 
         End Sub
 
-        Sub Calculate_Shear_Reinforcement_for_Beam_Section_EC2(ByRef MyCE As ConcreteSection, ByRef TempS As String, ByRef MyI As ProjectInformation, ByRef MyCode As ConcreteCode, ByRef MyXML As MyXML_Result, ByRef IsTopReinforcement As Boolean, ByRef Naxial As Double, ByRef VE2 As Double, ByRef VE1 As Double, ByRef ElementType As Integer)
+        Sub Calculate_Shear_Reinforcement_for_Beam_Section_EC2(ByRef MyCE As ConcreteSection, ByRef TempS As String, ByRef MyI As ProjectInformation, ByRef MyCode As ConcreteCode, ByRef MyXML As MyXML_Result, ByRef IsTopReinforcement As Boolean, ByRef Naxial As Double, ByRef VE2 As Double, ByRef VE1 As Double, ByRef ElementType As Integer, ByRef SectionIsAdequateForShearB As Boolean)
 
             Dim TempV01, TempBWW, TempVRdMax, TempVRCM, Asw, Sv_MaxLeftC, TempCRDC, VEDRed As Double
             Dim TempK01, TempCP, Pl As Double
             Dim Length_Dia_Factor_smaller, Length_Dia_Factor_larger As Double
 
             Dim IsSectionAdequateForShearB, IsReinfAdequateForShearB As Boolean
-            EC2_SectionAdequateB = True
+            SectionIsAdequateForShearB = True
 
             TempCRDC = Return_CRDC(MyCode.gConc, TempS, MyI, MyXML)
             TempK01 = Return_k_shear_beams(MyCE, TempS, MyI, MyXML)
@@ -265,7 +260,7 @@ Partial Module MOD_RCsolver_Calculations
                 ' Strut crushing is checked against VE1, while VE2 decided whether reinforcement
                 ' is needed.
                 Call Is_Shear_reinf_needed(VE1, TempVRdMax, TempS, IsSectionAdequateForShearB, False, MyXML)
-                EC2_SectionAdequateB = IsSectionAdequateForShearB
+                SectionIsAdequateForShearB = IsSectionAdequateForShearB
 
                 ' Determine Asw
                 '===================
