@@ -294,6 +294,7 @@ Partial Module MOD_SlopeStabl
                 If FSnew < FSmin Then FSnew = FSmin + Deep_FS * Niter
                 Call MP_CalculateEI(S, FSnew, DR_Side)
                 lamDAnew = MP_Lamda_EQ10(S, DR_Side)
+                If Double.IsNaN(lamDAnew) Or Double.IsInfinity(lamDAnew) Then lamDAnew = Lamda
                 ' k >= 1 guarantees at least two passes, so a starting lambda that happens to
                 ' satisfy the tolerance is not accepted on the first pass.
                 If Math.Abs(Lamda - lamDAnew) <= TOLOERANCEE And k >= 1 Then
@@ -421,6 +422,7 @@ L__Start_standard:
                 If FSnew < FSmin Then FSnew = FSmin + Deep_FS * Niter
                 Call MP_CalculateEI(S, FSnew, DR_Side)
                 lamDAnew = MP_Lamda_EQ10(S, DR_Side)     'Lamda(new)=lamdaCALC
+                If Double.IsNaN(lamDAnew) Or Double.IsInfinity(lamDAnew) Then lamDAnew = Lamda
                 If Math.Abs(Lamda - lamDAnew) <= TOLOERANCEE And k >= 1 Then
                     If ((FSnew >= FS * (1 - SL.TOL)) And (FSnew <= FS * (1 + SL.TOL))) Then
                         Dim T_err_base As Double
@@ -674,8 +676,8 @@ L__Start_standard:
                 For i = startNonzeroEi To II
                     sideN = S.Slices(i).DX * (S.Slices(i).EiR + S.Slices(i).EiL) * Math.Tan(S.Slices(i).anDIR)
                     sideN = sideN + S.Slices(i).Ax * S.Slices(i).Wn * 2 * (S.Slices(i).Zcw - 0.5 * (S.Slices(i).Zs1 + S.Slices(i).Zs2))
-                    sideN = sideN + 2 * (Slices(i).UtF + Slices(i).uTwave) * Math.Sin(S.Slices(i).aTdir) * S.Slices(i).Hi
-                    sideN = sideN + 2 * Slices(i).MFX
+                    sideN = sideN + 2 * (S.Slices(i).UtF + S.Slices(i).uTwave) * Math.Sin(S.Slices(i).aTdir) * S.Slices(i).Hi
+                    sideN = sideN + 2 * S.Slices(i).MFX
                     sum = sum + sideN
                     sideD = S.Slices(i).DX * (S.Slices(i).MP_F_xL * S.Slices(i).EiL + S.Slices(i).MP_F_xR * S.Slices(i).EiR)
                     sum1 = sum1 + sideD
@@ -686,8 +688,8 @@ L__Start_standard:
                     ' The right-to-left sweep uses the absolute value of Ax, while the
                     ' left-to-right sweep keeps its sign.
                     sideN = sideN + Math.Abs(S.Slices(i).Ax) * S.Slices(i).Wn * 2 * (S.Slices(i).Zcw - 0.5 * (S.Slices(i).Zs1 + S.Slices(i).Zs2))
-                    sideN = sideN + 2 * (Slices(i).UtF + Slices(i).uTwave) * Math.Sin(S.Slices(i).aTdir) * S.Slices(i).Hi
-                    sideN = sideN + 2 * Slices(i).MFX
+                    sideN = sideN + 2 * (S.Slices(i).UtF + S.Slices(i).uTwave) * Math.Sin(S.Slices(i).aTdir) * S.Slices(i).Hi
+                    sideN = sideN + 2 * S.Slices(i).MFX
                     sum = sum + sideN
                     sideD = S.Slices(i).DX * (S.Slices(i).MP_F_xL * S.Slices(i).EiL + S.Slices(i).MP_F_xR * S.Slices(i).EiR)
                     sum1 = sum1 + sideD
