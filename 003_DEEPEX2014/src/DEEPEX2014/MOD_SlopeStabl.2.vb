@@ -101,6 +101,7 @@ PasCaseLeft:
 
             If LeftWedgeExists = False Then
                 ae = ae & "Left intersection wedge point not found" & vbCrLf
+                bb = False
                 GoTo ExitFunction
             End If
         Else
@@ -148,6 +149,7 @@ PasCaseRight:
             RightWedgeExists = Find_Line_StageIntersection(False, XRIGHT, YRIGHT, TanFi, ST, xRightWedgeAtSurface, yRightWedgeAtSurface)
             If RightWedgeExists = False Then
                 ae = ae & "Right intersection wedge point not found" & vbCrLf
+                bb = False
                 GoTo ExitFunction
             End If
         Else
@@ -186,7 +188,7 @@ RightSideDone:
         LeftxArmExists = Max(Int((MyW.X - XLEFT) / S.DX), 5)
         RightxArmExists = Max(Int((XRIGHT - (MyW.X + MyW.W)) / S.DX), 5)
         If (LeftxArmExists + RightxArmExists) < S.nX Then
-            LeftxArmExists = Int(S.nX / LeftxArmExists)
+            LeftxArmExists = Int(S.nX / 2)
             RightxArmExists = S.nX - LeftxArmExists
         End If
 
@@ -363,20 +365,25 @@ ExitFunction:
                             FailureSurfaceCircleYI(0) = Yc
                         End If
                     Else
+                        bb = False
                         GoTo ExitFunction
                     End If
 
                 Else
+                    LeftN = LeftN + 1
+                    ReDim Preserve FailureSurfaceCircleXI(LeftN)
+                    ReDim Preserve FailureSurfaceCircleYI(LeftN)
+                    ReDim Preserve FailureSurfaceCircleZI(LeftN)
+                    FailureSurfaceCircleZI(1) = FailureSurfaceCircleZI(0)
+                    FailureSurfaceCircleXI(1) = FailureSurfaceCircleXI(0)
+                    FailureSurfaceCircleYI(1) = FailureSurfaceCircleYI(0)
                     If Find_VALatX(Xground, Zground, Xc + R, ySurfaceRight, 0) Then
                         If ySurfaceRight >= Yc Then
                             FailureSurfaceCircleXI(LeftN) = Xc + R
                             FailureSurfaceCircleYI(LeftN) = Yc
-                            LeftN = LeftN + 1
-                            ReDim Preserve FailureSurfaceCircleXI(LeftN)
-                            ReDim Preserve FailureSurfaceCircleYI(LeftN)
-                            ReDim Preserve FailureSurfaceCircleZI(LeftN)
                         End If
                     Else
+                        bb = False
                         GoTo ExitFunction
                     End If
                 End If
@@ -513,6 +520,7 @@ ExitFunction:
             LeftWedgeExists = Find_Line_SurfaceIntersection(xWedgeAtSurface, yWedgeAtSurface, TanFi, xLeftWedgeAtSurface, yLeftWedgeAtSurface, Xground, Zground, True)
             If LeftWedgeExists = False Then
                 ae = ae & "Left intersection wedge point not found" & vbCrLf
+                bb = False
                 GoTo ExitFunction
             End If
         End If
@@ -683,13 +691,14 @@ RightSideDone:
 
         ix = xs.GetUpperBound(0)
         ' The loop walks backwards so that removals do not shift indices not yet checked. It drops
-        ' each point whose x, rounded to 3 decimals, is not greater than the x before it. narm is
-        ' not trimmed to match.
+        ' each point whose x, rounded to 3 decimals, is not greater than the x before it. The arm
+        ' of the segment ending at that point is removed from narm as well.
         For i = ix To 1 Step -1
             'check to see is the arm has been placed on top of the wedge , if so then remove it
             If Math.Round(xs(i), 3) <= Math.Round(xs(i - 1), 3) Then
                 Array_RemoveItem(xs, i)
                 Array_RemoveItem(ys, i)
+                Array_RemoveItem(narm, i - 1)
             End If
         Next i
 ExitFunction:
@@ -772,8 +781,8 @@ ExitFunction:
         End If
         cc = SLS.Crack_Depth
         Dim MyK As Integer
-        ' In automatic mode the depth is 2*c*tan(PI/4 + Fi/2)^2 / Gt, with Fi in radians. For c =
-        ' 10, Fi = 30 degrees and Gt = 20, tan(60 degrees)^2 = 3, so the depth is 3.0.
+        ' In automatic mode the depth is 2*c*tan(PI/4 + Fi/2) / Gt, with Fi in radians. For c =
+        ' 10, Fi = 30 degrees and Gt = 20, tan(60 degrees) = 1.732, so the depth is 1.732.
         If SLS.Crack_Auto Then
 
             Dim Fi As Double
@@ -799,7 +808,7 @@ ExitFunction:
                 Exit Sub
             End If
 
-            cc = 2 * CVS * Tan(PI / 4 + Fi / 2) ^ 2 / tempsoil.Gt
+            cc = 2 * CVS * Tan(PI / 4 + Fi / 2) / tempsoil.Gt
         End If
 
         MyK = Xs.GetUpperBound(0)
@@ -885,7 +894,7 @@ EXCEEDED1:
 
 
             If i <> MyK - 1 Then
-                MyI = i - 1
+                MyI = i + 1
                 ReDim Preserve Xs(MyI)
                 ReDim Preserve Ys(MyI)
             End If
@@ -894,8 +903,8 @@ EXCEEDED1:
             ' point is moved to depth cc.
             MyI = Xs.GetUpperBound(0)
 
-            DYSURFACE = ZSURFACE_BEFORE - Ys(MyI - 1)
-            DYSURFACE_AFTER = ZSURFACE_AFTER - Ys(MyI)
+            DYSURFACE = ZSURFACE_AFTER - Ys(MyI - 1)
+            DYSURFACE_AFTER = ZSURFACE_BEFORE - Ys(MyI)
 
 
             'ajuste the x and z coordinate of this new point
