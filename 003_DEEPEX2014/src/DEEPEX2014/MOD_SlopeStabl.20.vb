@@ -305,9 +305,9 @@ Partial Module MOD_SlopeStabl
 
         Public Function SUM_BaseFY(ByRef N As Double, ByRef TB As Double, ByRef Ang As Double) As Double
             Dim SumFY As Double
-            ' N and TB resolved with the base angle in radians. Ang = 0 returns TB, and Ang = 90
-            ' degrees returns N.
-            SumFY = N * Math.Sin(Ang) + TB * Math.Cos(Ang)
+            ' N and TB resolved with the base angle in radians. Ang = 0 returns N, and Ang = 90
+            ' degrees returns TB.
+            SumFY = N * Math.Cos(Ang) + TB * Math.Sin(Ang)
             Return SumFY
         End Function
 
@@ -389,7 +389,7 @@ Partial Module MOD_SlopeStabl
                 'PUll the support out 
                 Try
                     ' An exception from any support ends the loop. Forces already placed for
-                    ' earlier supports stay on the slices, and no error is raised.
+                    ' earlier supports stay on the slices, and the error is passed to the caller.
                     Sv = DS.Supports.Count - 1
                     For S2 = 0 To Sv
                         If DS.Supports(S2).IsActive(MyN) = False Then Continue For
@@ -607,7 +607,7 @@ Partial Module MOD_SlopeStabl
 
                     Next S2
                 Catch ex As Exception
-
+                    Throw
                 End Try
             End If
 
