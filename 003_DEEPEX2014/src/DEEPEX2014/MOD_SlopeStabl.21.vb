@@ -385,7 +385,7 @@ Partial Module MOD_SlopeStabl
 
                             For I1 = 0 To S.Slices.GetUpperBound(0)
                                 If Temp1(N).X < S.Slices(I1).Xs2 And Temp1(N).X >= S.Slices(I1).Xs1 Then
-                                    If Temp1(N).X <= S.Slices(I1).Xs2 And Temp1(N).X > S.Slices(I1).Xs1 Then
+                                    If Temp1(N).X < S.Slices(I1).Xs2 And Temp1(N).X >= S.Slices(I1).Xs1 Then
                                         tempa = -Slices(I1).an
                                         tempv = DS.SoilNailFacings(q).BM_CheckXX(MyN).VcapX
                                         S.Slices(I1).Force_GenerateMomentsForcesToSlices(tempv, Temp1(N).X, Temp1(N).Y, tempa, DR_Side, False)
