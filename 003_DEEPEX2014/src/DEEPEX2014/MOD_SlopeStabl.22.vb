@@ -290,13 +290,13 @@ reduxIf:
                     DR_SideLocal = -1
                 Case 1  'right side specified
                     DR_SideLocal = 1
-                ' Mode 2 compares the first point with Ys(Ms), the start of the last slice. Equal
+                ' Mode 2 compares the first point with Ys(Ms + 1), the end of the surface. Equal
                 ' heights, or Ms of 1 or less, keep the base side.
                 Case 2  'the lowest side
                     If Ms > 1 Then
-                        If Ys(0) > Ys(Ms) Then
+                        If Ys(0) > Ys(Ms + 1) Then
                             DR_SideLocal = -1
-                        ElseIf Ys(Ms) > Ys(0) Then
+                        ElseIf Ys(Ms + 1) > Ys(0) Then
                             DR_SideLocal = 1
                         End If
                     End If
