@@ -343,6 +343,7 @@ Partial Module MOD_SlopeStabl
                     End If
                 Next
             Catch ex As Exception
+                Throw
             End Try
         End Sub
 
@@ -364,6 +365,7 @@ Partial Module MOD_SlopeStabl
                     End If
                 Next
             Catch ex As Exception
+                Throw
             End Try
         End Sub
 
@@ -422,6 +424,7 @@ Partial Module MOD_SlopeStabl
                     End If
                 Next
             Catch ex As Exception
+                Throw
             End Try
         End Sub
 
@@ -446,6 +449,7 @@ Partial Module MOD_SlopeStabl
                     End If
                 Next
             Catch ex As Exception
+                Throw
             End Try
         End Sub
 #End Region
