@@ -137,18 +137,20 @@ SLLine:
                                     End If
                                 End If
                             Else
-                                ' End 0 lies outside the slice band, so end 1 is taken as the kept
-                                ' end and the strip is cut where it crosses the top or bottom.
-                                q2Z = SUR.Qz(1, MyN)
+                                ' End 0 lies outside the slice band, so the strip is cut where it
+                                ' crosses the top or bottom; end 1 is clipped the same way if it
+                                ' also lies outside.
+                                MyZ1 = Math.Max(Z_Down1, Math.Min(Z_Up1, SUR.z(1, MyN)))
+                                q2Z = dQz * (MyZ1 - SUR.z(0, MyN)) + SUR.Qz(0, MyN)
                                 If SUR.z(0, MyN) > Z_Up1 Then
                                     q1Z = dQz * (Z_Up1 - SUR.z(0, MyN)) + SUR.Qz(0, MyN)
-                                    AREA = (q1Z + q2Z) * Math.Abs(Z_Up1 - SUR.z(1, MyN)) / 2
+                                    AREA = (q1Z + q2Z) * Math.Abs(Z_Up1 - MyZ1) / 2
                                     Qy_StripLoad = AREA
                                     GoTo ExitSub
                                 Else
                                     If SUR.z(0, MyN) < Z_Down1 Then
                                         q1Z = dQz * (Z_Down1 - SUR.z(0, MyN)) + SUR.Qz(0, MyN)
-                                        AREA = (q1Z + q2Z) * Math.Abs(Z_Down1 - SUR.z(1, MyN)) / 2
+                                        AREA = (q1Z + q2Z) * Math.Abs(Z_Down1 - MyZ1) / 2
                                         Qy_StripLoad = AREA
                                         GoTo ExitSub
                                     End If
@@ -227,7 +229,7 @@ SLLine:
                         If MyRatio = 1 Then GoTo one
                     End If
 
-                    IsFoundOne = Mod_Math.LineSegmentsIntesect(xs1, ys1, xs2, ys1, SUR.x(0), SUR.z(0, MyN), SUR.x(1), SUR.z(1, MyN), Z_Up1, Z_Down1)
+                    IsFoundOne = Mod_Math.LineSegmentsIntesect(xs1, yt1, xs2, yt2, SUR.x(0), SUR.z(0, MyN), SUR.x(1), SUR.z(1, MyN), Z_Up1, Z_Down1)
                     If IsFoundOne = True Then
                         MyRatio += 1
                         XX(MyRatio) = Z_Up1
@@ -336,7 +338,7 @@ ExitSub:
                 ' The x range is half-open, so a load exactly on a shared edge goes only to the
                 ' slice on its right.
                 If L.X >= S.Slices(Num).Xs1 And L.X < S.Slices(Num).Xs2 Then
-                    z1 = MOD_DeepCalculator.Y_SurfaceGeneral(m, L.X, DS, P3)
+                    z1 = MOD_DeepCalculator.Y_SurfaceGeneral(MyN1, L.X, DS, P3)
                     ' Slip-surface elevation at L.X, interpolated linearly between Zs1 and Zs2.
                     ' Example: Zs1 = -5, Zs2 = -3, DX = 2, offset 0.5 gives -4.5.
                     z2 = (S.Slices(Num).Zs2 - S.Slices(Num).Zs1) / S.Slices(Num).DX * (L.X - S.Slices(Num).Xs1) + S.Slices(Num).Zs1
