@@ -195,7 +195,8 @@ Partial Module MOD_SlopeStabl
                                                    ByRef S As SlidingSurface, _
                                                    ByVal SLP As SlopePoint, ByRef DS As MOD_DesignSectionClass.DesignSection, _
                                                    ByRef LF As Double, ByRef P3 As MOD_3D_Project.Project3D_Deep) As Double
-            Dim Nb, N1, Zs, Zc As Integer
+            Dim Nb, N1 As Integer
+            Dim Zs, Zc As Double
             Dim DZ As Double = 0
             Dim DQ As Double = 0.0
 
@@ -309,7 +310,7 @@ Partial Module MOD_SlopeStabl
                             ' DZ now holds the change of pressure per unit x, so each step raises
                             ' the pressure by DZ * DX.
                             DZ = DZ / (S.x(1) - S.x(0))
-                            For II = 0 To NPLc
+                            For II = 0 To NPLc - 1
                                 Ux = LX + DX
                                 Upz2 = Upz + DZ * DX
                                 Uz2 = MOD_DeepCalculator.Y_SurfaceGeneral(MyN, Ux, DS, P3)
@@ -323,13 +324,16 @@ Partial Module MOD_SlopeStabl
                                 I1 = Mod_Math.Find_Centroid_TrapezoidVals(LX, Uz, Ux, Uz2, Upz, Upz2, Xc, Zc)
 
                                 If I1 Then
-                                    If Xc >= SF.Slices(II).Xs1 And Xc <= SF.Slices(S2).Xs2 Then
+                                    If Xc >= SF.Slices(0).Xs1 And Xc <= SF.Slices(S2).Xs2 Then
                                         'calculate the moment depth
                                         DepthOfAction = SLP.Y - Zc
                                         Qx += DepthOfAction * DQ
 
                                     End If
                                 End If
+                                LX = Ux
+                                Uz = Uz2
+                                Upz = Upz2
                             Next
                         End If
 
@@ -344,10 +348,10 @@ Partial Module MOD_SlopeStabl
                         If S.x(1) <> S.x(0) Then
                             DZ = S.Qx(1, MyN) - S.Qx(0, MyN)
                             DZ = DZ / (S.x(1) - S.x(0))
-                            For II = 0 To NPLc
+                            For II = 0 To NPLc - 1
                                 Ux = LX + DX
                                 Upz2 = Upz + DZ * DX
-                                Uz2 = CDbl(Uz = Zstep)
+                                Uz2 = Uz + Zstep
                                 DL = Math.Sqrt(DX ^ 2 + (Uz2 - Uz) ^ 2)
                                 DQ = (Upz + Upz2) * DL / 2
                                 I1 = Mod_Math.Find_Centroid_TrapezoidVals(LX, Uz, Ux, Uz2, Upz, Upz2, Xc, Zc)
@@ -365,6 +369,9 @@ Partial Module MOD_SlopeStabl
                                         End If
                                     End If
                                 End If
+                                LX = Ux
+                                Uz = Uz2
+                                Upz = Upz2
                             Next
                         Else
                             'Zero plan area surcharge
@@ -375,7 +382,9 @@ Partial Module MOD_SlopeStabl
                             Upz = S.Qx(0, MyN)
                             ' With zero plan width, the step length is the vertical step |Zstep|.
                             DL = Math.Abs(Zstep)
-                            For II = 0 To NPLc
+                            For II = 0 To NPLc - 1
+                                Upz2 = Upz + (S.Qx(1, MyN) - S.Qx(0, MyN)) / NPLc
+                                Uz2 = Uz + Zstep
                                 DQ = (Upz + Upz2) * DL / 2
                                 I1 = Mod_Math.Find_Centroid_TrapezoidVals(LX, Uz, Ux, Uz2, Upz, Upz2, Xc, Zc)
                                 If Xc >= SF.Slices(0).Xs1 And Xc <= SF.Slices(S2).Xs2 Then
@@ -389,6 +398,8 @@ Partial Module MOD_SlopeStabl
                                         End If
                                     End If
                                 End If
+                                Uz = Uz2
+                                Upz = Upz2
                             Next
                         End If
 
@@ -409,7 +420,8 @@ Partial Module MOD_SlopeStabl
                                                   ByVal SLP As SlopePoint, ByRef DS As MOD_DesignSectionClass.DesignSection, _
                                                   ByRef LF As Double, ByRef P3 As MOD_3D_Project.Project3D_Deep) As Double
 
-            Dim Nb, N1, Zs, Zc As Integer
+            Dim Nb, N1 As Integer
+            Dim Zs, Zc As Double
             Dim DZ As Double = 0
             Dim DQ As Double = 0.0
 
@@ -468,7 +480,8 @@ Partial Module MOD_SlopeStabl
                                                          ByVal SLP As SlopePoint, ByRef DS As MOD_DesignSectionClass.DesignSection, _
                                                          ByRef LF As Double, ByRef P3 As MOD_3D_Project.Project3D_Deep) As Double
 
-            Dim Nb, N1, Zs, Zc As Integer
+            Dim Nb, N1 As Integer
+            Dim Zs, Zc As Double
             Dim DZ As Double = 0
             Dim DQ As Double = 0.0
 
