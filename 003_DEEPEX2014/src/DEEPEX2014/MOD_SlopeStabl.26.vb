@@ -789,6 +789,8 @@ Partial Module MOD_SlopeStabl
             MyRedPen.Width = 2
 
             Draw_SlipSlices(g, S, MyG, Xo, Yo, DrawArrowsB, ShowNormalB, ShowWaterB, ShowShearB, ShowOnlySelectedB, ShowValB, MyRedPen, MyBluePen)
+            MyRedPen.Dispose()
+            MyBluePen.Dispose()
 
 
         End Sub
