@@ -97,6 +97,7 @@ Partial Module MOD_SlopeStabl
                     s2.NailTC(4, i) = s1.NailTC(4, i)
                 Next
             Else
+                s2.NailForcesMOB = Nothing
                 s2.NailForces = Nothing
                 s2.NailIint = Nothing
                 s2.NailXint = Nothing
@@ -159,6 +160,7 @@ Partial Module MOD_SlopeStabl
             Dim Index As Integer
 
             Try
+                Index = -1
                 Index = Slices.GetUpperBound(0)
                 ReDim s2.Slices(Index)
 
@@ -189,6 +191,7 @@ Partial Module MOD_SlopeStabl
             Dim Index As Integer
 
             Try
+                Index = -1
                 Index = S1.Slices.GetUpperBound(0)
                 ReDim s2.Slices(Index)
 
