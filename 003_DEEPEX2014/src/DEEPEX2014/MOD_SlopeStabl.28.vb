@@ -173,8 +173,8 @@ Partial Module MOD_SlopeStabl
                 ' Moment of the strip load about the check point, taken at the midpoint of the two
                 ' points with the averaged intensities. Only its sign is used, so scaling by the
                 ' strip width would not change the result. Example: Xcheck=10, Zcheck=0, x=2 and
-                ' 6, z=1 and 1, Qx=0, Qz=-20 at both ends gives tempM=(10-4)*(-20)+(0-1)*0=-120.
-                Dim tempM As Double = (Xcheck - CenterM) * CenterFz + (Zcheck - CenterV) * (CenterFx)
+                ' 6, z=1 and 1, Qx=0, Qz=-20 at both ends gives tempM=(10-4)*(-20)-(0-1)*0=-120.
+                Dim tempM As Double = (Xcheck - CenterM) * CenterFz - (Zcheck - CenterV) * (CenterFx)
 
                 ' DR_Side flips the sign so one rule covers both excavation sides. In the example,
                 ' DR_Side=1 keeps -120 and gives LF_perm, while DR_Side=-1 gives +120 and
