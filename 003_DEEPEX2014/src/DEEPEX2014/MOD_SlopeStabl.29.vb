@@ -437,7 +437,7 @@ skipauto:
                                   ByRef TL As Double,
                                   ByRef TR As Double,
                                   ByRef FL As Double,
-                                  ByVal FR As Double,
+                                  ByRef FR As Double,
                                   ByRef MyU As Integer,
                                   ByRef MySoils As List(Of Soil),
                                   ByRef tempUserCode As General_SoilCode,
