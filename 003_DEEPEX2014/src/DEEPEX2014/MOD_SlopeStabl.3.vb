@@ -88,6 +88,7 @@ Partial Module MOD_SlopeStabl
                 Ai(ncurves) = 0
             End If
 101:
+            If xi Is Nothing Then Return b2
             Xa = xi(0)
             Xb = xi(xi.GetUpperBound(0))
 
@@ -157,6 +158,7 @@ Partial Module MOD_SlopeStabl
                 Ai(ncurves) = 0
             End If
 102:
+            If xi Is Nothing Then Return b2
             Xa = xi(0)
             Xb = xi(xi.GetUpperBound(0))
         End If
@@ -329,7 +331,7 @@ Partial Module MOD_SlopeStabl
                         If ib3 = 0 Then Array_InsertPoint(ys, 0, 0)
                         If ib3 > 0 And ib3 <= ys.GetUpperBound(0) Then Array_InsertPoint(ys, 0, ib3)
                         ys(ib3) = -Math.Sqrt(R ^ 2 - (xs(ib3) - Xc) ^ 2) + Yc
-                        If R = 0 And ok3 > 0 Then
+                        If Double.IsNaN(ys(ib3)) Or R = 0 Then
                             ys(ib3) = Find_VALinBetweenX(xs(ib3), xs(ib3 - 1), ys(ib3 - 1), xs(ib3 + 1), ys(ib3 + 1))
                         End If
 
@@ -363,9 +365,9 @@ Partial Module MOD_SlopeStabl
             End If
         Next iw
 
-        If nw > 0 Then
+        If nw >= 0 Then
             'Remove any points below the wall
-            For iw = 1 To nw
+            For iw = 0 To nw
                 If okwallin(iw) Then
 
 
