@@ -856,11 +856,11 @@ Partial Module MOD_SlopeStabl
             ReDim SX.PT(S1.PT.GetUpperBound(0))
 
             For I = 0 To S1.PT.GetUpperBound(0)
-                SX.PT(I).X = 2 * SX.PT(I).X - S1.PT(I).X
+                SX.PT(I).X = 2 * S2.PT(I).X - S1.PT(I).X
             Next I
 
             For I = 0 To S1.PT.GetUpperBound(0)
-                SX.PT(I).Y = 2 * SX.PT(I).Y - S1.PT(I).Y
+                SX.PT(I).Y = 2 * S2.PT(I).Y - S1.PT(I).Y
             Next I
 
             'FIRST CHECK IF ANY POINT OF THE SLIP SURFACE IS ABOVE
