@@ -163,9 +163,9 @@ Partial Module MOD_SlopeStabl
 
                 LP = SEC.PerformePilePushOverAllStagesAtLengthFromTop(DS, tempSP, MySoils, ZL, MyN, P3, DR_Side)
 
-                Dim Vcap As Double = LP.GetVcapAtDepth(depthAlong, MyN)
+                Dim Vcap As Double = LP.GetVcapAtDepth(SVPROF.depth(i), MyN)
 
-                Dim Mcap As Double = LP.GetMcapAtDepth(depthAlong, MyN, DR_Side)
+                Dim Mcap As Double = LP.GetMcapAtDepth(SVPROF.depth(i), MyN, DR_Side)
 
                 Dim iU As Integer = LP.LateralPY(MyN).PY.GetUpperBound(0)
                 ReDim SVPROF.lateralPY(i).PY(0 To iU)
