@@ -326,7 +326,7 @@ Partial Module MOD_SlopeStabl
                         fitness(i) = 1000000
                     End If
 
-                ElseIf softLayerSurfaces.Count > 0 AndAlso i - eliteCount - 1 < softLayerSurfaces.Count Then
+                ElseIf i > eliteCount AndAlso softLayerSurfaces.Count > 0 AndAlso i - eliteCount - 1 < softLayerSurfaces.Count Then
                     ' Use remaining soft layer surfaces
                     Dim softIndex As Integer = (i - eliteCount - 1) Mod softLayerSurfaces.Count
                     ' softIndex starts at 0 again for slot eliteCount+1, so the best soft layer
