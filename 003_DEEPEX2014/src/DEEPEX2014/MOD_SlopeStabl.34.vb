@@ -112,15 +112,15 @@ Partial Module MOD_SlopeStabl
             End Select
 
             ' Add a minimum spacing check to prevent points from being too close
-            For i As Integer = 1 To nPoints
-                If child.PT(i).X <= child.PT(i - 1).X Then
-                    ' Points are too close, adjust X slightly
+            For i As Integer = 1 To nPoints - 1
+                If child.PT(i).X <= child.PT(i - 1).X OrElse child.PT(i).X >= child.PT(nPoints).X Then
+                    ' Points are too close or past the fixed end, adjust X slightly
                     Dim minSpacing As Double = 0.1  ' Minimum spacing in feet
                     Dim totalLength As Double = child.PT(nPoints).X - child.PT(0).X
                     ' For example, a span of 40 with nPoints = 10 gives a spacing of 2.0; very
                     ' short spans fall back to 0.1.
                     Dim pointSpacing As Double = Math.Max(totalLength / (nPoints * 2), minSpacing)
-                    child.PT(i).X = child.PT(i - 1).X + pointSpacing
+                    child.PT(i).X = child.PT(i - 1).X + Math.Min(pointSpacing, (child.PT(nPoints).X - child.PT(i - 1).X) / (nPoints - i + 1))
                 End If
             Next
         End Sub
@@ -364,8 +364,8 @@ Partial Module MOD_SlopeStabl
             RandomizePoints(resultSurface, 0.1)
 
             ' Ensure the endpoints are at their designated elevation
-            resultSurface.PT(0).Y = yLeft
-            resultSurface.PT(nPoints).Y = yRight
+            resultSurface.PT(0).Y = yLeft - 0.1
+            resultSurface.PT(nPoints).Y = yRight - 0.1
 
             ' Check and validate the surface
             Return ValidateSurface(resultSurface, DS, SL, MyN, P3, xground, zground)
