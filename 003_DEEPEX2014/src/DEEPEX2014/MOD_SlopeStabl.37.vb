@@ -640,7 +640,7 @@ Namespace DEEPEX2014
                     End If
 
                     ' Dynamically adjust LMC parameter based on acceptance rate for efficiency
-                    If acceptanceRate > 2 * targetAcceptance Then
+                    If (1 - acceptanceRate) < 0.5 * (1 - targetAcceptance) Then
                         ' Accepting too many solutions - reduce thermal length
                         T_LMC *= 0.5
                     ElseIf acceptanceRate < 0.5 * targetAcceptance Then
@@ -652,7 +652,7 @@ Namespace DEEPEX2014
                     T_k = VFSA_param * Math.Exp(-T0_multiplier * k ^ (1 / n))
 
                     ' Also reduce LMC thermal length for more refined search as optimization progresses
-                    T_LMC = Math.Max(T_LMC * Math.Exp(-T0_multiplier * k ^ (1 / n)), 0.000001)
+                    T_LMC = Math.Max(T_LMC * Math.Exp(-T0_multiplier * (k ^ (1 / n) - (k - 1) ^ (1 / n))), 0.000001)
 
                     ' Update history
                     For iExcur As Integer = inner_iter - 1 To 1 Step -1
