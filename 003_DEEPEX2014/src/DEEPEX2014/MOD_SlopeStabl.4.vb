@@ -253,7 +253,7 @@ Partial Module MOD_SlopeStabl
                             Array_RemoveItem(xs, ipt0 - 1)
                             Array_RemoveItem(ys, ipt0 - 1)
                         Else
-                            If ipt0 < numx - 2 Then
+                            If ipt0 < xs.GetUpperBound(0) - 1 Then
                                 If xs(ipt0 + 1) - xs(ipt0) < dxls Then
                                     Array_RemoveItem(xs, ipt0 + 1)
                                     Array_RemoveItem(ys, ipt0 + 1)
@@ -349,6 +349,10 @@ Partial Module MOD_SlopeStabl
             g.DrawLine(pen1, intX2, intY2, intX2, intY)
 
         End If
+        pen1.Dispose()
+        myf.Dispose()
+        textColor1.Dispose()
+        textColor2.Dispose()
 
 
     End Sub
@@ -404,6 +408,7 @@ Partial Module MOD_SlopeStabl
         ' The band width is at most 0.1 and shrinks so the FS range spans at least about six
         ' bands.
         vstep = Math.Min(vShadeStep, (maxR - minR) / 6)
+        If vstep <= 0 Then vstep = vShadeStep
         ' For example, minR = 1.23 and maxR = 2.07 give vstep = 0.1, fsMin = 1.1 and fsMax = 2.1.
         ' The clamps below then make fsMin 1.0, which gives 12 levels.
         fsMin = Int(minR / vstep) * vstep - vstep
@@ -420,7 +425,7 @@ Partial Module MOD_SlopeStabl
         Next
         ' Keeps ae = 255 - (1 + ishades) * stepmultiply at 0 or above for the last level. For
         ' example, 40 levels give stepmultiply = 255 / 41 ≈ 6.22, and the last ae is 0.
-        If stepmultiply * vTotalLevels > 255 Then stepmultiply = 255 / (vTotalLevels + 1)
+        If stepmultiply * (vTotalLevels + 1) > 255 Then stepmultiply = 255 / (vTotalLevels + 1)
 
         h = 5.0#
         w = 1.0#
@@ -772,6 +777,9 @@ Partial Module MOD_SlopeStabl
             tmp1 = New SolidBrush(MyColor)
             g.FillPath(tmp1, gpath)
         End If
+        If tmp1 IsNot Nothing Then tmp1.Dispose()
+        gpath.Dispose()
+        myPen.Dispose()
 
 
     End Sub
@@ -875,6 +883,9 @@ Partial Module MOD_SlopeStabl
                 yf1 = Y1 - 10
                 g.DrawString(Math.Round(Pw(i1, i2).FSrot, 2), myf, textColor1, xf1, yf1)
 
+                myPen.Dispose()
+                textColor1.Dispose()
+                myf.Dispose()
                 Exit Sub
 
 
@@ -914,6 +925,9 @@ Partial Module MOD_SlopeStabl
             Next
         Next
 
+        myPen.Dispose()
+        textColor1.Dispose()
+        myf.Dispose()
     End Sub
 
 End Module
