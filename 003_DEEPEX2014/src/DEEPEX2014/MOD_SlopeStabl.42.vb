@@ -256,6 +256,7 @@ Partial Module MOD_SlopeStabl
                 myPen.Color = Color.OrangeRed
                 g.DrawLine(myPen, Q, R, k, l)
             End If
+            myPen.Dispose()
 
         End Sub
         Public Sub Draw_WavePressuresOnTop(ByRef g As System.Drawing.Graphics, ByRef Xo As Integer, ByRef Yo As Integer, ByRef MyG As MODgraphs.GraphSetting, ByRef SCL As Double, ByRef ShowValB As Boolean, ByRef MyFontT As Font, ByRef MyBR As Brush)
@@ -308,13 +309,14 @@ Partial Module MOD_SlopeStabl
             End If
 
             'DRAW THE LEFT SIDE NORMAL BASE STRESS
-            Draw_Arrow_FromTo(g, i, J, L1, L2, CStr(System.Math.Round(ubL, 3)), ShowValB, Color.Blue, MyFontT, MyBR)
+            Draw_Arrow_FromTo(g, i, J, L1, L2, CStr(System.Math.Round(uWaveTL, 3)), ShowValB, Color.Blue, MyFontT, MyBR)
 
             'DRAW THE RIGHT SIDE NORMAL BASE STRESS
-            Draw_Arrow_FromTo(g, k, l, M, N, CStr(System.Math.Round(ubR, 3)), ShowValB, Color.Blue, MyFontT, MyBR)
+            Draw_Arrow_FromTo(g, k, l, M, N, CStr(System.Math.Round(uWaveTR, 3)), ShowValB, Color.Blue, MyFontT, MyBR)
 
             myPen.Color = Color.Blue
             g.DrawLine(myPen, i, J, k, l)
+            myPen.Dispose()
 
 
         End Sub
