@@ -213,6 +213,7 @@ Partial Module MOD_SlopeStabl
             S2.DL = Me.DL
             S2.S = Me.S
             S2.AnglePlate = Me.AnglePlate
+            S2.UsePercentageLoss = Me.UsePercentageLoss
 
 
             S2.UsePlate = Me.UsePlate
