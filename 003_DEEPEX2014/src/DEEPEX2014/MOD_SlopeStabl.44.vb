@@ -222,6 +222,8 @@ Partial Module MOD_SlopeStabl
                 g.DrawString(TEXTfromMOD, MyFont, tb, TXTX, TXTY)   'Ratio
             End If
 
+            pnA.Dispose()
+            tb.Dispose()
         End Sub
 
         Public Sub DrawResult(ByRef g As System.Drawing.Graphics, ByVal MyStage As Integer,
@@ -350,6 +352,8 @@ DrawShear:
                 End If
             Catch ex As Exception
             End Try
+            pnA.Dispose()
+            tb.Dispose()
         End Sub
 
         Public Sub DrawDistribution(ByRef g As System.Drawing.Graphics, ByVal MyStage As Integer, ByVal Xo As Integer,
@@ -368,22 +372,35 @@ DrawShear:
             Dim a As Double
             Dim myPath As New Drawing2D.GraphicsPath
             Dim myPathT As New Drawing2D.GraphicsPath
+            Dim iDX As Integer, iDY As Integer
+            Dim xRef As Double
+            Dim yRef As Double
+            If MyG.ReverseX = False Then
+                iDX = 1 : xRef = MyG.Xmin
+            Else
+                iDX = -1 : xRef = MyG.Xmax
+            End If
+            If MyG.ReverseY = False Then
+                iDY = 1 : yRef = MyG.Ymin
+            Else
+                iDY = -1 : yRef = MyG.Ymax
+            End If
             a = (Angle * Math.PI / 180)
             ' Leftward nails are turned by pi so the diagram stays on the same side. Each node is
-            ' moved R pixels along (-sin a, -cos a), which is perpendicular to the nail with Y
-            ' pointing down, so positive values plot upward.
+            ' moved R pixels along (-sin a, -cos a) when only Y is reversed, and along its mirror
+            ' image for other axis settings, so the diagram stays perpendicular to the nail.
             If Math.Cos(a) < 0 Then a = a + Math.PI * (-1)
 
 
-            ' Here Y is measured down from Ymax and the reverse flags are not read.
-            ax = Xo + (X - MyG.Xmin) * ScaleX
-            ay = Yo + (MyG.Ymax - Z) * ScaleY
+            ' Positions use the same reference edges and reverse flags as Draw.
+            ax = Xo + (X - xRef) * iDX * ScaleX
+            ay = Yo + (Z - yRef) * iDY * ScaleY
 
 
             For i = 0 To Xi.GetUpperBound(0)
                 R = SFdistribute(i, MyStage) * SCLdraw / S
-                bx = Xo + (Xi(i) - MyG.Xmin) * ScaleX - R * Math.Sin(a)
-                by = Yo + (MyG.Ymax - Zi(i)) * ScaleY - R * Math.Cos(a)
+                bx = Xo + (Xi(i) - xRef) * iDX * ScaleX - R * Math.Sin(a) * iDX
+                by = Yo + (Zi(i) - yRef) * iDY * ScaleY + R * Math.Cos(a) * iDY
                 myPath.AddLine(ax, ay, bx, by)
                 ax = bx
                 ay = by
@@ -392,8 +409,8 @@ DrawShear:
 
             ' The path ends at the tip without offset, and CloseFigure joins it back to the head,
             ' giving a filled polygon along the nail.
-            bx = Xo + (X2 - MyG.Xmin) * ScaleX
-            by = Yo + (MyG.Ymax - Z2) * ScaleY
+            bx = Xo + (X2 - xRef) * iDX * ScaleX
+            by = Yo + (Z2 - yRef) * iDY * ScaleY
             myPath.AddLine(ax, ay, bx, by)
 
             myPath.CloseFigure()
@@ -404,21 +421,21 @@ DrawShear:
 
             'DRAW MOBILIZED
 
-            ax = Xo + (X - MyG.Xmin) * ScaleX
-            ay = Yo + (MyG.Ymax - Z) * ScaleY
+            ax = Xo + (X - xRef) * iDX * ScaleX
+            ay = Yo + (Z - yRef) * iDY * ScaleY
 
             For i = 0 To Xi.GetUpperBound(0)
                 R = SFdistributeMOB(i, MyStage) * SCLdraw / S
-                bx = Xo + (Xi(i) - MyG.Xmin) * ScaleX - R * Math.Sin(a)
-                by = Yo + (MyG.Ymax - Zi(i)) * ScaleY - R * Math.Cos(a)
+                bx = Xo + (Xi(i) - xRef) * iDX * ScaleX - R * Math.Sin(a) * iDX
+                by = Yo + (Zi(i) - yRef) * iDY * ScaleY + R * Math.Cos(a) * iDY
                 myPathT.AddLine(ax, ay, bx, by)
                 ax = bx
                 ay = by
 
             Next i
 
-            bx = Xo + (X2 - MyG.Xmin) * ScaleX
-            by = Yo + (MyG.Ymax - Z2) * ScaleY
+            bx = Xo + (X2 - xRef) * iDX * ScaleX
+            by = Yo + (Z2 - yRef) * iDY * ScaleY
             myPathT.AddLine(ax, ay, bx, by)
 
             myPathT.CloseFigure()
@@ -428,6 +445,10 @@ DrawShear:
 
             g.FillPath(tb, myPathT)
 
+            myPath.Dispose()
+            myPathT.Dispose()
+            pnA.Dispose()
+            tb.Dispose()
         End Sub
 
         ''' <summary>
