@@ -242,6 +242,7 @@ SkipCheck:
           Yint = iz
           iSliceInt = ix1
           InterVertFaceB = True
+          pAsBoundaryB = False
           GoTo SkipIntersection
         End If
       End If
@@ -580,17 +581,17 @@ SkipIntersection:
 
     Public Function CriterionC3(ByRef Tn As Double, ByRef Rn As Double, ByRef Rc As Double) As Double
       CriterionC3 = 0 'equation
-      ' A negative Rn returns 0.
-      If Rn >= 0 Then CriterionC3 = Rc * Sqrt(Max(1 - (Tn / Rn) ^ 2, 0))
+      ' A zero or negative Rn returns 0.
+      If Rn > 0 Then CriterionC3 = Rc * Sqrt(Max(1 - (Tn / Rn) ^ 2, 0))
     End Function
     Public Function CriterionC4(ByRef MyPu As Double, ByRef MyPo As Double, ByRef Mo As Double, ByRef Dfix As Double, ByRef Lo As Double, ByRef Tn As Double, ByRef Rn As Double, ByRef MyI As ProjectInformation) As Double
       Dim Tc4 As Double = 0
       Dim Tc4le As Double = 0
       Tc4 = ReturnNailTco(Mo, Lo, Tn, Rn)
       Tc4le = ReturnNailTc4max(MyPu, Mo, Lo, Tn, Rn, Dfix, MyI)
-      ' The result is Tc4 from ReturnNailTco, the 3.12·(Mo/Lo) form, which is 2.34·Mo/Lo when
-      ' Tn/Rn = 0.5.
-      CriterionC4 = Min(Tc4, Tc4)
+      ' The result is the lesser of Tc4 from ReturnNailTco, the 3.12·(Mo/Lo) form, which is
+      ' 2.34·Mo/Lo when Tn/Rn = 0.5, and the limit value Tc4le.
+      CriterionC4 = Min(Tc4, Tc4le)
     End Function
 
     Public Sub ApplyExternalInternalAnalyis(ByRef SL As List(Of MOD_SlopeStabl.SoilNail), UseInternalB As Boolean)
