@@ -331,7 +331,7 @@ Partial Module MOD_SlopeStabl
                     W1(MyB).PlateRATMmaxGlobal = Math.Max(W1(MyB).PlateRATMmaxGlobal, W2(MyB).PlateRATMmax)
                     W1(MyB).PlateRATPmaxGlobal = Math.Max(W1(MyB).PlateRATPmaxGlobal, W2(MyB).PlateRATPmax)
                     W1(MyB).RmaxGlobal = Math.Max(W1(MyB).RmaxGlobal, W2(MyB).Rmax)
-                    W1(MyB).RminGlobal = Math.Max(W1(MyB).RminGlobal, W2(MyB).Rmin)
+                    W1(MyB).RminGlobal = Math.Min(W1(MyB).RminGlobal, W2(MyB).Rmin)
                     W1(MyB).FheadMaxGlobal = Math.Max(W1(MyB).FheadMaxGlobal, W2(MyB).FheadMax)
                 Next MyB
             Catch ex As Exception
