@@ -105,9 +105,8 @@ Partial Module MOD_SlopeStabl
 
                     With P(k)
                         .B = myWidth + (i * myDw)
-                        ' Btop is read from P(i), indexed by the outer loop counter, so it is
-                        ' taken from the first plates added and not from the plate being filled.
-                        .Btop = P(i).B
+                        ' Btop is taken from the width of the plate being filled.
+                        .Btop = .B
                         .ShapeType = 0
 
                         .t1 = myDt + (j * myDtStep)
@@ -328,7 +327,7 @@ Partial Module MOD_SlopeStabl
         Public Function Calculate_VRD3(ByRef VRd1 As Double, ByRef fyd As Double, ByRef SAsw As Double, ByRef Angle As Double, ByRef Per As Double) As Double
             Dim TempAngle As Double
             TempAngle = Angle * Math.PI / 180.0#
-            Calculate_VRD3 = VRd1 + SAsw * fyd * Math.Sin(Angle / Per)
+            Calculate_VRD3 = VRd1 + SAsw * fyd * Math.Sin(TempAngle) / Per
         End Function
 
 #End Region
