@@ -164,7 +164,9 @@ Partial Module MOD_SlopeStabl
             ' cover every figure already in it.
             GRP.AddLines(PTG)
             GRP.CloseFigure()
-            g.FillPath(New SolidBrush(FillColor), GRP)
+            Using FillBrush As New SolidBrush(FillColor)
+                g.FillPath(FillBrush, GRP)
+            End Using
             g.DrawPath(Pens.Black, GRP)
         End Sub
 
@@ -493,12 +495,17 @@ Partial Module MOD_SlopeStabl
                     g.DrawPath(p0, ggS)
 
                 End If
+                p0.Dispose()
+                ggS.Dispose()
 
             End If
 
             ' The outline is drawn last so it stays visible over the fill and bars.
             g.DrawPath(P, GrS)
 L0:
+            If GrS IsNot Nothing Then GrS.Dispose()
+            If P IsNot Nothing Then P.Dispose()
+            If B IsNot Nothing Then B.Dispose()
         End Sub
 
         ''' <summary>
@@ -698,8 +705,8 @@ L0:
             ' Read before AddStage, so nst is the upper bound before the extra stage.
             Dim nst As Integer = Me.IsActive.GetUpperBound(0)
             AddStage()
-            For i = nst - 1 To MyN + 1 Step -1
-                CopyStage(i, i - 1, False)
+            For i = nst To MyN + 1 Step -1
+                CopyStage(i - 1, i, False)
             Next
         End Sub
 
