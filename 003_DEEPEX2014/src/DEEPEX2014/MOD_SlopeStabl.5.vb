@@ -174,6 +174,10 @@ Partial Module MOD_SlopeStabl
         End If
 
 
+        MyPEN.Dispose()
+        MyFont.Dispose()
+        MyBrush.Dispose()
+        MyBrusht.Dispose()
     End Sub
 
     Public Sub Draw_SlopePointFS(ByRef g As Graphics, ByRef Pw As SlopePoint, ByRef MyG As MODgraphs.GraphSetting, MyI As MODprojectInfo.ProjectInformation, Xo As Integer, Yo As Integer)
@@ -239,6 +243,9 @@ Partial Module MOD_SlopeStabl
             MyPEN.Color = Color.Gray
 
         End If
+        MyPEN.Dispose()
+        MyBrush.Dispose()
+        MyFont.Dispose()
 
     End Sub
     Public Function PrintSlopeSliceResults(ByRef SL As SlopeSurface, ByRef SLP As SlopePoint, MyN As Integer, ByRef nn1 As Integer, ByRef nn2 As Integer,
@@ -367,6 +374,7 @@ Partial Module MOD_SlopeStabl
         ' This is one label column plus at most 51 slice columns.
         Nclms = Min(Nclms, 52)
 
+        MyFont.Dispose()
         MyFont = New Font("Times New Roman", 12, FontStyle.Underline)
         TextLabel = "Stage " & MyN & ": Slope Stability Critical Slice Results, Rotation Point x= " &
         Math.Round(SLP.X, 2) & " y= " & Math.Round(SLP.Y, 2) & " FS= " & Math.Round(SLP.FSrot, 2)
@@ -396,15 +404,18 @@ Partial Module MOD_SlopeStabl
             Xt = yitem
             Yt = Myy
             ev.Graphics.DrawRectangle(MyPen, Xt, Yt, wI, hI)
+            MyFont.Dispose()
             MyFont = New Font("Times New Roman", 8, FontStyle.Italic)
             ' Centres roughly, allowing 2.5 pixels per character at 8 pt.
             xitem = Xt + (wI / 2) - (TableS(row, 0).Length * 2.5)
             ev.Graphics.DrawString(TableS(row, 0), MyFont, MyBrush, xitem, Myy + 10)
 
+            MyFont.Dispose()
             MyFont = New Font("Times New Roman", 8, FontStyle.Regular)
             xitem = Xt + (wI / 2) - (TableS(row, 1).Length * 2.5)
             ev.Graphics.DrawString(TableS(row, 1), MyFont, MyBrush, xitem, Myy + 25)
 
+            MyFont.Dispose()
             MyFont = New Font("Times New Roman", 6, FontStyle.Regular)
 
             For N = 2 To Nclms
@@ -417,6 +428,9 @@ Partial Module MOD_SlopeStabl
         Next
         ' Returns the height used, so the caller can place what follows. For example, 10 slices
         ' give 40 + 20 * 11 = 260.
+        MyFont.Dispose()
+        MyPen.Dispose()
+        MyBrush.Dispose()
         PrintSlopeSliceResults = hI + (20 * Nclms)
 
 
@@ -636,13 +650,13 @@ Partial Module MOD_SlopeStabl
 
             Dim DX As Double
             Dim DY As Double
-            ' The moment is FY × DX + FX × DY, with the offsets taken from the force point to the
+            ' The moment is FX × DY − FY × DX, with the offsets taken from the force point to the
             ' centre. For example, F = 10 at angle 0 acting at (0, 0) with centre (0, 5) gives 10
             ' × 5 = 50. A failure leaves the default of 0.
             DX = Xc - Xf
             DY = Yc - Yf
             'eccentricity of shear force
-            Moment_ForceAboutPoint = FY * DX + FX * DY
+            Moment_ForceAboutPoint = FX * DY - FY * DX
         Catch ex As Exception
 
         End Try
