@@ -249,8 +249,8 @@ Partial Module MOD_SlopeStabl
                 ' failure stay merged while the rest do not.
                 For i = 0 To W1.Count - 1
 
-                    ConcreteCheck_PassMaxChecksToC1(W1(i).BM_CheckXXGlobal, W1(i).BM_CheckXXmax)
-                    ConcreteCheck_PassMaxChecksToC1(W1(i).BM_CheckYYglobal, W1(i).BM_CheckYYmax)
+                    ConcreteCheck_PassMaxChecksToC1(W1(i).BM_CheckXXGlobal, W2(i).BM_CheckXXmax)
+                    ConcreteCheck_PassMaxChecksToC1(W1(i).BM_CheckYYglobal, W2(i).BM_CheckYYmax)
                     ' Runs after the two lines above so the combined global check sees the
                     ' directional globals just updated.
                     ConcreteCheck_PassMaxChecksToC1(W1(i).BM_CheckGlobal, W1(i).BM_CheckXXGlobal)
