@@ -122,7 +122,7 @@ Calculate:
                         If SUR.z(0, MyN) >= yt And SUR.z(1, MyN) >= yt Then 'pointload is above the surface
                             Qy_StripLoad = 0
                             GoTo EndPo
-                        ElseIf SUR.z(0, MyN) <= ys And SUR.z(1, MyN) <= yt Then ' the point load is below the surface => no shear loss
+                        ElseIf SUR.z(0, MyN) <= ys And SUR.z(1, MyN) <= ys Then ' the point load is below the surface => no shear loss
                             Qy_StripLoad = 0
                             GoTo EndPo
                         ElseIf ys <= SUR.z(0, MyN) And SUR.z(0, MyN) <= yt Then ' load starts above surface
@@ -139,14 +139,15 @@ Calculate:
                                 GoTo EndPo
                             End If
                         Else ' if the load starts from the top
-                            q2Z = SUR.Qz(1, MyN)
+                            sX2 = Min(Max(SUR.z(1, MyN), ys), yt)
+                            q2Z = Slope1 * (sX2 - SUR.z(0, MyN)) + SUR.Qz(0, MyN)
                             If SUR.z(0, MyN) > yt Then
                                 q1Z = Slope1 * (yt - SUR.z(0, MyN)) + SUR.Qz(0, MyN)
-                                Qy_StripLoad = (q1Z + q2Z) * Abs(yt - SUR.z(1, MyN)) / 2
+                                Qy_StripLoad = (q1Z + q2Z) * Abs(yt - sX2) / 2
                                 GoTo EndPo
                             ElseIf SUR.z(0, MyN) < ys Then
                                 q1Z = Slope1 * (ys - SUR.z(0, MyN)) + SUR.Qz(0, MyN)
-                                Qy_StripLoad = (q1Z + q2Z) * Abs(ys - SUR.z(1, MyN)) / 2
+                                Qy_StripLoad = (q1Z + q2Z) * Abs(ys - sX2) / 2
                                 GoTo EndPo
                             Else
                                 GoTo EndPo
@@ -212,7 +213,7 @@ Calculate:
                 End If
 
                 ' Tests if the Upper Point load intersects the extended highets ploint of the arc.
-                QuadrilateralOK = LineSegmentsIntesect(xs2, yt2, xs2, yt2, SUR.x(0), SUR.z(0, MyN), SUR.x(1), SUR.z(1, MyN), yt, ys)
+                QuadrilateralOK = LineSegmentsIntesect(xs1, yt1, xs2, yt2, SUR.x(0), SUR.z(0, MyN), SUR.x(1), SUR.z(1, MyN), yt, ys)
                 If QuadrilateralOK = True Then
                     yMax = yMax + 1
                     WP(yMax) = yt
@@ -318,7 +319,7 @@ EndPo:
     ''' every active vehicle axle.
     ''' </summary>
     Public Sub Find_Ylimits_VehicleLoads(ByRef MyN As Integer, ByRef MyW As MOD_WallTemplate.WallInstance, ByRef SP As List(Of MOD_Supports.Support), ByRef F1() As MOD_Surcharges.Vehicle, ByRef y1 As Double, ByRef y2 As Double, ByRef SL As SlopeSearch)
-        Dim N, M As Integer
+        Dim N, M, MyS As Integer
         Dim yMin, yMax, SP_max, SP_count As Double
         Dim NeedsRecalculation As Boolean = False
         'this procedure is applied, whenever there are vehicle loads, which are posssible to act on several headers of the supported anchor
@@ -337,15 +338,15 @@ EndPo:
             Try
                 For N = 0 To F1.GetUpperBound(0)
                     If F1(N).IsActive(MyN) = True Then
-                        ' MyN is ByRef. The clamp is applied after the IsActive test and persists
-                        ' for later vehicles and for the caller.
-                        MyN = Min(MyN, F1.GetUpperBound(0)) 'the dimension with header corner values stores the max value as stage
+                        ' The clamp is applied per vehicle after the IsActive test and does not
+                        ' change MyN.
+                        MyS = Min(MyN, F1(N).yA.GetUpperBound(2)) 'the dimension with header corner values stores the max value as stage
                         ' Both sides (index 0 and 1) of each axle extend the range.
                         For M = 0 To F1(N).AxleOffset.GetUpperBound(0)
-                            yMin = Min(yMin, F1(N).yA(M, 0, MyN))
-                            yMax = Max(yMax, F1(N).yA(M, 0, MyN))
-                            yMin = Min(yMin, F1(N).yA(M, 1, MyN))
-                            yMax = Max(yMax, F1(N).yA(M, 1, MyN))
+                            yMin = Min(yMin, F1(N).yA(M, 0, MyS))
+                            yMax = Max(yMax, F1(N).yA(M, 0, MyS))
+                            yMin = Min(yMin, F1(N).yA(M, 1, MyS))
+                            yMax = Max(yMax, F1(N).yA(M, 1, MyS))
                             NeedsRecalculation = True
                         Next
                     End If
