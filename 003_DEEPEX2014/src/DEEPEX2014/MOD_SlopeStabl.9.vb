@@ -172,12 +172,12 @@ Partial Module MOD_SlopeStabl
 
 
         If S.UtF(nI) <> 0 Then
-            ' The top water force starts from the origin, not from the end of the support
-            ' segments. Its direction comes from the angle a of the slice top.
-            tempx(0) = 0
-            tempY(0) = 0
-            tempx(1) = -S.UtF(nI) * Sin(a)
-            tempY(1) = -S.UtF(nI) * Cos(a)
+            ' The top water force starts from the end of the previous segment. Its direction
+            ' comes from the angle a of the slice top.
+            tempx(0) = tempx(1)
+            tempY(0) = tempY(1)
+            tempx(1) = tempx(0) - S.UtF(nI) * Sin(a)
+            tempY(1) = tempY(0) - S.UtF(nI) * Cos(a)
             tmpGraph = New correlationControl.GraphCurve("Top water force= " & Math.Round(S.UtF(nI), 3) & LB, Color.Blue, tempx, tempY)
             graph.addCurve(tmpGraph)
         End If
@@ -510,6 +510,8 @@ Partial Module MOD_SlopeStabl
         End If ' option surface : single radius A/B
         mPath.CloseAllFigures()
         g.DrawPath(pen, mPath)
+        mPath.Dispose()
+        pen.Dispose()
     End Sub
     Public Sub DrawSlopeCircleRegion(ByRef g As Graphics, ByRef SL As SlopeSearch, ByRef MyN As Integer, ByRef MyG As GraphSetting, MyI As ProjectInformation, ByVal Xo As Integer, ByVal Yo As Integer, ByRef DS As DesignSection, ByRef Windex As Integer, ByRef MyFont As Font, ByRef OptionShowCoord As Boolean)
 
@@ -620,6 +622,7 @@ Partial Module MOD_SlopeStabl
             g.DrawString(msg, MyFont, Brushes.Black, xmin + 5, ymax)
             g.DrawString(msg2, MyFont, Brushes.Black, xmax + 5, ymin)
         End If
+        pen.Dispose()
     End Sub
 
 End Module
