@@ -716,7 +716,7 @@ Module MOD_SlurryTrench
                 If dD >= 0.0# Then
                     Pressurey = gD * ((PressureH - dD) ^ 2) / 2.0# * Ls
                 ElseIf dD < 0.0# Then
-                    Pressurey = gD * (PressureH - dD) * (((2 * MySLcomb.EL(0)) - (2 * dD) + PressureH) / 2.0#) * Ls
+                    Pressurey = gD * PressureH * ((PressureH - (2 * dD)) / 2.0#) * Ls
                 End If
                 ' Levels at or above the slurry surface get no slurry support.
                 If PressureH <= dD Then Pressurey = 0.0#
@@ -768,7 +768,7 @@ Module MOD_SlurryTrench
                             Pub = (((PressureH - yy1) ^ 2) * gwt) / (2 * Math.Cos(((yj) * Math.PI) / 180.0#)) * Ls
                         End If
                         If yy1 < 0.0# Then
-                            Pub = (((2 * PressureH) - (2 * yy1) + PressureH) * (PressureH - yy1) * gwt) / (2 * Math.Cos(((yj) * Math.PI) / 180.0#)) * Ls
+                            Pub = ((PressureH - (2 * yy1)) * PressureH * gwt) / (2 * Math.Cos(((yj) * Math.PI) / 180.0#)) * Ls
                         End If
                         Puby = (Pub * Math.Sin(((yj) * Math.PI) / 180.0#))
                         Pubx = (Pub * Math.Cos(((yj) * Math.PI) / 180.0#))
@@ -837,7 +837,7 @@ Module MOD_SlurryTrench
                         ' surface. It tapers linearly from full at the surface to zero at depth
                         ' Ls.
                         If MySLcomb.EL(J) >= (MySLcomb.EL(0) - Ls) Then
-                            If UseCustomQ = False Then Tp = Tp + (q * Ka(0) * (VPh2 + VPh) * PassA * (Ls - (MySLcomb.EL(0) - MySLcomb.EL(J))) / Ls / 2)
+                            If UseCustomQ = False Then Tp = Tp + (q * Ka(qql) * (VPh2 + VPh) * PassA * (Ls - (MySLcomb.EL(0) - MySLcomb.EL(J))) / Ls / 2)
                             If UseCustomQ Then
                                 delP = Pf / (Ls * PressureH * Math.Tan(((yj) * Math.PI) / 180.0#))
                                 Tp = Tp + (delP * Ka(0) * (VPh2 + VPh) * (Ls - (MySLcomb.EL(0) - MySLcomb.EL(J))) / Ls)
@@ -1200,7 +1200,7 @@ Module MOD_SlurryTrench
                 If dD >= 0.0# Then
                     Pressurey = gD * ((PressureH - dD) ^ 2) / 2.0# * MyLs
                 ElseIf dD < 0.0# Then
-                    Pressurey = gD * (PressureH - dD) * (((2 * MySLcomb.EL(0)) - (2 * dD) + PressureH) / 2.0#) * MyLs
+                    Pressurey = gD * PressureH * ((PressureH - (2 * dD)) / 2.0#) * MyLs
                 End If
                 If PressureH <= dD Then Pressurey = 0.0#
                 qql = 1
@@ -1273,15 +1273,15 @@ Module MOD_SlurryTrench
                     Tc = 0.0#
                     VerSur = 0.0#
                     TotalW = slideS.IntegrateSideResistance(True, PW_Y, F_Cr, False, TotalQN, TotalC)
-                    Tc = slideS.IntegrateBaseCohesion(Ls)
+                    Tc = slideS.IntegrateBaseCohesion(MyLs)
                     For ISA As Integer = 0 To slideS.Slices.GetUpperBound(0)
                         slideS.Slices(ISA).EiL = 0.0#
                         slideS.Slices(ISA).EiR = slideS.Slices(ISA).FluidForceAtBase(D0, gD, MyLs)
                     Next ISA
 
-                    TotalW = slideS.IntergrateAndCalculateNormalReactions(Ls)
-                    Tw = slideS.IntegrateBaseFrictionalResistance(Ls)
-                    Ptotal = slideS.IntegrateDrivingForcesInSliceDirection(Ls)
+                    TotalW = slideS.IntergrateAndCalculateNormalReactions(MyLs)
+                    Tw = slideS.IntegrateBaseFrictionalResistance(MyLs)
+                    Ptotal = slideS.IntegrateDrivingForcesInSliceDirection(MyLs)
                     ' The net horizontal water-minus-slurry force is projected with the base angle
                     ' of the first slice.
                     Ptotal = Ptotal + (Pubx - Pressurey) * Math.Cos(slideS.Slices(0).an)
@@ -1496,10 +1496,12 @@ Module MOD_SlurryTrench
                 ' DrawRectangle takes width before height, so h1 is the column width and w1 the
                 ' 40-unit header height.
                 ev.Graphics.DrawRectangle(pen1, x1, y1, h1, w1)
+                F1.Dispose()
                 F1 = New Font("Times New Roman", 8, FontStyle.Italic)
                 ' Text is centred at about 2.5 units per character, and 3 in data cells.
                 pass = x1 + (h1 / 2) - (HeaderT(I, 0).Length * 2.5)
                 ev.Graphics.DrawString(HeaderT(I, 0), F1, b1, pass, Myy + 10)
+                F1.Dispose()
                 F1 = New Font("Times New Roman", 8, FontStyle.Regular)
                 pass = x1 + (h1 / 2) - (HeaderT(I, 1).Length * 2.5)
                 ev.Graphics.DrawString(HeaderT(I, 1), F1, b1, pass, Myy + 25)
@@ -1514,12 +1516,14 @@ Module MOD_SlurryTrench
                 Next J
             Next I
             If MySL(0).UseActive2D Then
+                F1.Dispose()
                 F1 = New Font("Times New Roman", 8, FontStyle.Regular)
                 MyStr = "Active pressure method used for 2D-Solutions."
                 x2 = x2 + 20
                 ev.Graphics.DrawString(MyStr, F1, b1, MyXo, x2)
             End If
             If MySL(0).UseFSNoWater Then
+                F1.Dispose()
                 F1 = New Font("Times New Roman", 8, FontStyle.Regular)
                 MyStr = "NOTE: FACTOR OF SAFETY DEFINITION = (Pfluid-Pwater)/ Pdrive, Pdrive does not include Pwater"
                 x2 = x2 + 20
@@ -1529,6 +1533,10 @@ Module MOD_SlurryTrench
 
             ' The height is 40 for the header, 20 per MyRows and 20 more. Example: three
             ' combinations give 140. The UseFSNoWater note adds 20, the UseActive2D note does not.
+            F1.Dispose()
+            pen1.Dispose()
+            b1.Dispose()
+            b2.Dispose()
             PrintSlurryCombinations = w1 + (20 * MyRows) + 20
 
         End Function
@@ -1643,6 +1651,8 @@ Module MOD_SlurryTrench
         Sub ModifyUnits_TrenchComb(ByRef T As SlurryCombination, ByVal U As UnitConversion, ByVal DoRound As Boolean)
             Dim J As Integer, N As Integer
             T.Dslurry *= U.L
+            T.svDslurry *= U.L
+            T.MyMesh *= U.L
             T.Dtrench *= U.L
             ' A missing EL array is skipped by the Catch.
             Try
@@ -1668,6 +1678,7 @@ Module MOD_SlurryTrench
 
             If DoRound Then
                 T.Dslurry = Math.Round(T.Dslurry, U.rL)
+                T.svDslurry = Math.Round(T.svDslurry, U.rL)
                 T.Dtrench = Math.Round(T.Dtrench, U.rL)
                 Try
                     N = T.EL.GetUpperBound(0)
