@@ -709,9 +709,9 @@ Partial Module MOD_SoilCodes
         S1.S(IX).F_gBackFill_Bearing = 1.35
         S1.S(IX).F_gBackFill_Sliding = 1.0
 
-        ' ULS 6 passes combination 1, not 6, so this call gives it the same case factors as ULS 1.
-        ' The sequence of arguments is 1, 2, 3, 4, 5, 1, 7, 8, 9.
-        SetCanadianCSA_S6_19_CaseFactors(S1.S(IX), 1)
+        ' ULS 6 passes combination 6, so this call gives it its own case factors.
+        ' The sequence of arguments is 1, 2, 3, 4, 5, 6, 7, 8, 9.
+        SetCanadianCSA_S6_19_CaseFactors(S1.S(IX), 6)
 
         IX = IX + 1
         S1.S(IX).Name = "ULS 7"
