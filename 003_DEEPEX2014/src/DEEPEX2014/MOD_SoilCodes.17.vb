@@ -982,6 +982,10 @@ Partial Module MOD_SoilCodes
             ' would not be overwritten.
             SetAASHTOcaseFactors(S1.S(i), ASCE7_22_Extraordinary, False)
 
+            S1.S(i).HasFloodFactor = True
+            S1.S(i).FS_FLOOD_COASTAL.SetValues(0.0, 0)
+            S1.S(i).FS_FLOOD_NONCOASTAL.SetValues(0.0, 0)
+
 
             'Allowing to overwrite currently implemented water factors
             If WaterFactorOverride > 0 Then
