@@ -1490,8 +1490,8 @@ Partial Module MOD_SoilCodes
         S1(JJ).S(I).UseWallFS = True
         S1(JJ).S(I).AllowFSgeoUSER = False
         S1(JJ).S(I).IsService = False
-        S1(JJ).S(I).F_Qskin = S1(JJ).S(1).F_Su
-        S1(JJ).S(I).F_QskinNails = S1(JJ).S(1).F_Qskin
+        S1(JJ).S(I).F_Qskin = S1(JJ).S(I).F_Su
+        S1(JJ).S(I).F_QskinNails = S1(JJ).S(I).F_Qskin
         S1(JJ).S(I).RcombPiles = 0
         S1(JJ).S(I).RcombHelical = 0
         S1(JJ).S(I).F_Slope = 1
