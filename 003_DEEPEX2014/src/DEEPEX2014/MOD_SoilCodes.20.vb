@@ -213,7 +213,7 @@ Partial Module MOD_SoilCodes
         S1.S(A).F_gDSTAB = 1.1
         S1.S(A).F_gSTAB = 0.9
         S1.S(A).F_RES = 1.0
-        S1.S(A).F_WaterDR = M2_Load * AdditionalFactor
+        S1.S(A).F_WaterDR = M2_Load_Perm * AdditionalFactor
         S1.S(A).F_WaterRES = 1.0
         S1.S(A).F_HYDgDST = 1.35
         S1.S(A).F_HYDgSTAB = 0.9
