@@ -253,6 +253,12 @@ Partial Module MOD_SoilCodes
             End If
 
 
+            If IncludeMSE Then
+                i += 1
+                s(0, i) = "Bear FS.mse"
+                s(1, i) = Math.Round(SC.F_BearingMSE, 3)
+            End If
+
             i += 1
             s(0, i) = "FS paratia STR"
             ' When no wall factor applies, the cell shows a service text instead of a number.
