@@ -16,7 +16,7 @@ Partial Module MOD_SoilCodes
         ' The base of 16, plus ReDim's inclusive upper bound, gives 17 slots: one for each row
         ' written unconditionally in either language branch. Each conditional row below must add
         ' one here under the same test, or the writes run past the end of the array.
-        Dim NumberOfLines = mod_SoilCodes.CANADIAN_CASE_3
+        Dim NumberOfLines As Integer = 16
 
 
         ' This reserves the anchor skin factor row, which is written only when user GEO factors
