@@ -406,7 +406,7 @@ NextI_CodeBis:
                 For ii = 0 To ICount
                     UserSoilCodeApplyIndexToDesignSection(DS(i), ii, False)
                     If UseCombB(i) = False Then
-                        UserSoilCodeApplyIndexToDesignSection(DS(iComb(i)), 0, True)
+                        UserSoilCodeApplyIndexToDesignSection(DS(i), 0, True)
                     End If
                 Next
             Next
