@@ -659,11 +659,11 @@ Partial Module MOD_SoilCodes
 
             Case 52
                 ' 52
-                S.FS_FLOOD_COASTAL.ValMax = MyFS : S.FS_FLOOD_COASTAL.ValMin = MyFS
+                S.FS_FLOOD_COASTAL.ValMax = MyFS : S.FS_FLOOD_COASTAL.ValMin = MyFSfavor
 
             Case 53
                 ' 53
-                S.FS_FLOOD_NONCOASTAL.ValMax = MyFS : S.FS_FLOOD_NONCOASTAL.ValMin = MyFS
+                S.FS_FLOOD_NONCOASTAL.ValMax = MyFS : S.FS_FLOOD_NONCOASTAL.ValMin = MyFSfavor
 
             Case 54
                 S.FS_AS1170_Flp_WellDefined.ValMax = MyFS : S.FS_AS1170_Flp_WellDefined.ValMin = MyFSfavor
@@ -678,7 +678,7 @@ Partial Module MOD_SoilCodes
                 S.FS_AS1170_FeU.ValMax = MyFS : S.FS_AS1170_FeU.ValMin = MyFSfavor
 
             Case 58
-                S.FS_AS1170_Fe.ValMax = MyFS : S.FS_AS1170_Fe.ValMin = MyFS
+                S.FS_AS1170_Fe.ValMax = MyFS : S.FS_AS1170_Fe.ValMin = MyFSfavor
 
         End Select
 
