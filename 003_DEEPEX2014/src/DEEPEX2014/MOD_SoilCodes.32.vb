@@ -332,6 +332,7 @@ Partial Module MOD_SoilCodes
                 S.FS_WV.ValMin = 0
                 S.FS_CV.ValMax = 1.3
                 S.FS_CV.ValMin = 0
+                Exit Sub
 
         End Select
 
@@ -566,6 +567,9 @@ Partial Module MOD_SoilCodes
                 SetAASHTO_OtherLoads(S, 1, 1) 'SETS EVERTYTHING ELSE TO 1
                 FS = 1
                 RS = 1
+                EH = 1
+                ES = 1
+                LL = 1
             Case 14
                 gF = 0
                 gD = 0
@@ -782,6 +786,8 @@ Partial Module MOD_SoilCodes
                 RS = 1
                 FFSH_FW = 1
                 FFSHH = 1.35
+                EH = 1
+                ES = 1
             Case 1
                 gF = 0
                 gD = 0
