@@ -72,9 +72,9 @@ Partial Module MOD_SoilCodes
                 s.F_Sliding = 1 / 0.95
                 s.F_ANCH_P = 1 / 0.5
                 s.F_ANCH_T = 1 / 0.5
-                s.FS_SteelStrip_Static = 0.65
+                s.FS_SteelStrip_Static = 0.75
                 s.FS_Geosynthetics_Static = 0.8
-                s.FS_SteelGrid_Static = s.FS_SteelStrip_Static
+                s.FS_SteelGrid_Static = 0.65
                 s.FS_SteelStrip_Eq = s.FS_SteelStrip_Static + 0.2
                 s.FS_SteelGrid_Eq = s.FS_SteelGrid_Static + 0.2
                 s.FS_Geosynthetics_Eq = s.FS_Geosynthetics_Static + 0.2
