@@ -319,8 +319,6 @@ Partial Module MOD_SoilCodes
 
                 s.FS_IC.SetValues(1.4, 0.0)
                 s.FS_ICA.SetValues(1.4, 0.0)
-                s.FS_IC.SetValues(0.0, 0.0)
-                s.FS_ICA.SetValues(0.0, 0.0)
                 s.F_gSTAB = 1.0
                 s.F_gDSTAB = 1.4
                 s.F_DriveEarth = 1.4
@@ -408,7 +406,7 @@ Partial Module MOD_SoilCodes
             Case 69
                 s.Name = "AREMA VIII-ASD: Group II+ICE"
 
-                SetAREMAGROUP_I_ASD(s, 1, 0, 0, 0, 1, 0, 0, 1, 0, 0, 0)
+                SetAREMAGROUP_I_ASD(s, 1, 0, 0, 0, 1, 0, 0, 0, 1, 0, 0)
                 s.HasOverstress = True
                 s.Overstress = 1.4
             Case 70
