@@ -39,9 +39,8 @@ Partial Module MOD_SoilCodes
 
         s.FS_CT.SetValues(valI, 0)
         s.FS_CE.SetValues(valCF, 0)
-        ' FS_WS and FS_WV take valSF in both arguments, while every other load here gets 0 as its
+        ' FS_WV takes valSF in both arguments, while every other load here gets 0 as its
         ' second value.
-        s.FS_WS.SetValues(valSF, valSF)
         s.FS_WV.SetValues(valSF, valSF)
         s.FS_FR.SetValues(valF, 0)
         s.FS_CR.SetValues(valOF, 0)
