@@ -220,7 +220,10 @@ Partial Module MOD_SoilCodes
                 .FS_ICA = FS_ICA.Clone
                 .FS_BL = FS_BL.Clone
                 .HasAccidentalEC7 = HasAccidentalEC7
-                .FS_AccidentalEC7 = FS_AccidentalEC7
+                .FS_AccidentalEC7 = FS_AccidentalEC7.Clone
+                .HasFloodFactor = HasFloodFactor
+                .FS_FLOOD_COASTAL = FS_FLOOD_COASTAL.Clone
+                .FS_FLOOD_NONCOASTAL = FS_FLOOD_NONCOASTAL.Clone
                 .HasOverstress = HasOverstress
                 .Overstress = Overstress
                 .RiskBasedMethodForPileCapacity = RiskBasedMethodForPileCapacity
