@@ -41,13 +41,13 @@ Partial Module MOD_SoilCodes
 
             temp = ""
             If DS.MySupportConcCodeALL <> CodeIndex_SupportALL_CONC Then
-                temp = "Concrete structural code for supports must be changed to " & ConcreteCodes(CodeIndex_Wall_CONC).Name & vbCrLf
-                If LangNumber = 1 Then temp = "La normativa per le verifiche  dei supporti in cls deve essere modificata in " & ConcreteCodes(CodeIndex_Wall_CONC).Name & vbCrLf
+                temp = "Concrete structural code for supports must be changed to " & ConcreteCodes(CodeIndex_SupportALL_CONC).Name & vbCrLf
+                If LangNumber = 1 Then temp = "La normativa per le verifiche  dei supporti in cls deve essere modificata in " & ConcreteCodes(CodeIndex_SupportALL_CONC).Name & vbCrLf
                 flagError = True
             End If
             If DS.MySupportConcCodeULT <> CodeIndex_SupportULT_CONC Then
-                temp = "Concrete structural code for supports must be changed to " & ConcreteCodes(CodeIndex_Wall_CONC).Name & vbCrLf
-                If LangNumber = 1 Then temp = "La normativa per le verifiche  dei supporti in cls deve essere modificata in " & ConcreteCodes(CodeIndex_Wall_CONC).Name & vbCrLf
+                temp = "Concrete structural code for supports must be changed to " & ConcreteCodes(CodeIndex_SupportULT_CONC).Name & vbCrLf
+                If LangNumber = 1 Then temp = "La normativa per le verifiche  dei supporti in cls deve essere modificata in " & ConcreteCodes(CodeIndex_SupportULT_CONC).Name & vbCrLf
                 flagError = True
             End If
             If temp <> "" Then tempECHO = tempECHO & temp
@@ -73,6 +73,7 @@ Partial Module MOD_SoilCodes
                 If LangNumber = 1 Then temp = "La normativa prevede la verifica a fessurazione degli elementi in cls." & vbCrLf
                 flagError = True
             End If
+            If temp <> "" Then tempECHO = tempECHO & temp
             Dim Nstgs As Integer
             Dim flagError2 As Boolean
 
