@@ -299,9 +299,12 @@ Partial Module MOD_SoilCodes
                         ' A negative value, as written when Sets was Nothing, skips the resize.
                         If j >= 0 Then Me.RedimensionAll(j)
                     Case "ResistanceFactors"
-                        ' Each element appends one set, while its values go to the position given
-                        ' by its ID attribute.
-                        Sets.Add(New Pile_ResistaceFactorsAASHTO_SET)
+                        ' Sets are appended only as far as needed to reach the position given by
+                        ' the ID attribute, where the values go.
+                        j = CInt(fChild.Attributes("ID").Value)
+                        While Sets.Count <= j
+                            Sets.Add(New Pile_ResistaceFactorsAASHTO_SET)
+                        End While
                         For Each fsChild As XmlNode In fChild.ChildNodes
                             j = CInt(fChild.Attributes("ID").Value)
                             Select Case fsChild.LocalName
