@@ -517,7 +517,7 @@ Partial Module MOD_SoilCodes
         S1.S(i).F_WaterRES = 1.00
         S1.S(i).F_HYDgDST = 1.0
         S1.S(i).F_HYDgSTAB = 1.0
-        S1.S(i).F_DriveEarth = 1.1
+        S1.S(i).F_DriveEarth = 1.0
         S1.S(i).UseGlobalMultiplierInParatie = True
         S1.S(i).F_LPfavor = 1.0
         S1.S(i).F_LVfavor = 0.0
