@@ -287,6 +287,7 @@ Module MOD_SoilEquationList
             lst_EQ.Add(E_BowlesSandAndGravel2_1981)
             lst_EQ.Add(E_BowlesSiltySand_1981)
             lst_EQ.Add(E_AASHTO_LRFD8th)
+            lst_EQ.Add(E_Dappolonia_1970)
             Return lst_EQ
         End Function
         ''' <summary>
