@@ -29,8 +29,17 @@ Module MOD_SoilStatPlanMap
             PT.Clear()
             PTEMPTY.Clear()
             Dim PTL As New List(Of MOD_SoilStatPoint.SoilStatPoint)
-            ' Points are averaged per boring between ELTOP and ELBOT before the fallback below
-            ' runs, so that fallback never changes which points are produced.
+            ' When the range has zero height, the top is reset to the first layer elevation of
+            ' boring 1, and the bottom is lowered by 10, or by 3.5 when UnitSystem > 1. For
+            ' example, ELTOP = ELBOT = -5 gives ELBOT = -15.
+            If ELTOP = ELBOT Then
+                ELTOP = B(1).MyLayers(1).EL
+                Dim minLayThick As Double = 10.0
+                If Project3D.GeneralInfo.UnitSystem > 1 Then minLayThick = 3.5
+                ELBOT -= minLayThick
+            End If
+            ' Points are averaged per boring between ELTOP and ELBOT after the fallback above
+            ' runs, so the points match the range shown in the header.
             PTL = MOD_SoilStatisticalSettings.SoilEstimationSet.GenerateListOfAveragePointsBetweenElevations(S.RES, ELTOP, ELBOT, ItemType, B, SOILTYPE)
             If PTL.Count > 0 Then
                 For Each P In PTL
@@ -43,16 +52,6 @@ Module MOD_SoilStatPlanMap
                     PN.z = P.VAL
                     PT.Add(PN)
                 Next
-            End If
-
-            ' When the range has zero height, the top is reset to the first layer elevation of
-            ' boring 1, and the bottom is lowered by 10, or by 3.5 when UnitSystem > 1. For
-            ' example, ELTOP = ELBOT = -5 gives ELBOT = -15.
-            If ELTOP = ELBOT Then
-                ELTOP = B(1).MyLayers(1).EL
-                Dim minLayThick As Double = 10.0
-                If Project3D.GeneralInfo.UnitSystem > 1 Then minLayThick = 3.5
-                ELBOT -= minLayThick
             End If
 
             ' This must run before drawing. DIV, MinVal and MaxVal set here drive the legend bar
@@ -263,18 +262,21 @@ Module MOD_SoilStatPlanMap
                             pointsScreen.Add(newPoint)
                             minZ = Math.Min(vertex.z, minZ)
                         Next
-                        Dim aPath As New System.Drawing.Drawing2D.GraphicsPath
-                        ' With fewer than three points the path stays empty, and the fill that
-                        ' follows paints nothing.
-                        If pointsScreen.Count > 2 Then aPath.AddPolygon(pointsScreen.ToArray)
-                        g.FillPath(New SolidBrush(gradient.InterpolateColor(minZ)), aPath)
+                        Using aPath As New System.Drawing.Drawing2D.GraphicsPath
+                            ' With fewer than three points the path stays empty, and the fill that
+                            ' follows paints nothing.
+                            If pointsScreen.Count > 2 Then aPath.AddPolygon(pointsScreen.ToArray)
+                            Using isoBrush As New SolidBrush(gradient.InterpolateColor(minZ))
+                                g.FillPath(isoBrush, aPath)
+                            End Using
+                        End Using
                     Next
                 End If
 
                 Dim lines As List(Of List(Of ValriLix.sVector3)) = trig.GetContourLines(gradient.ValueStep, dtm.vertexList)
 
                 If drawContour Then
-                    Dim isoPen As New Pen(gradient.ContourColor)
+                    Using isoPen As New Pen(gradient.ContourColor)
                     For Each line In lines
                         ' Only the first two points of each contour piece are drawn, as one
                         ' segment per piece.
@@ -293,6 +295,7 @@ Module MOD_SoilStatPlanMap
                             g.DrawLine(isoPen, p0, p1)
                         End If
                     Next
+                    End Using
                 End If
 
                 If drawTriangle Then 'draw triangle?
@@ -305,7 +308,7 @@ Module MOD_SoilStatPlanMap
                     AdjustVertex(v1, Xo, Yo, MyG)
                     AdjustVertex(v2, Xo, Yo, MyG)
 
-                    Dim aPath As New System.Drawing.Drawing2D.GraphicsPath
+                    Using aPath As New System.Drawing.Drawing2D.GraphicsPath
                     Dim myT(2) As Point
                     myT(0).X = v0.x
                     myT(0).Y = v0.y
@@ -316,7 +319,10 @@ Module MOD_SoilStatPlanMap
 
                     aPath.AddPolygon(myT)
 
-                    g.DrawPath(New Pen(gradient.PerimeterColor), aPath)
+                    Using perimeterPen As New Pen(gradient.PerimeterColor)
+                        g.DrawPath(perimeterPen, aPath)
+                    End Using
+                    End Using
                 End If
             End If
         End Sub
