@@ -18,7 +18,7 @@ Module MOD_SoilStatisticReportGen
                 S += "Estimation is examined for " & CStr(v.Count) & " different statistical analysis set definitions." & vbCrLf
                 S += "Assumptions, references, and results for each different set are presented in the following sections." & vbCrLf
             Else
-                S += "Assumptions, references, and results for each " & vbCrLf
+                S += vbCrLf & "Assumptions, references, and results for each " & vbCrLf
                 S += "parameter are presented in the following sections." & vbCrLf
             End If
 
