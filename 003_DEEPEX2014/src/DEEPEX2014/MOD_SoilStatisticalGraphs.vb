@@ -307,6 +307,7 @@ Namespace DEEPEX2014
                 NewPen.Width = 2
                 g.FillRectangle(MyClrB, LX, LY, myLegendWidth, myLegendHeight)
                 g.DrawRectangle(NewPen, LX, LY, myLegendWidth, myLegendHeight)
+                NewPen.Dispose()
                 myPIX = LX + 15
                 MyPIY = LY + 5
                 ' myPIY1 holds the text's x start, 10 px right of the mark centre line.
@@ -322,6 +323,9 @@ Namespace DEEPEX2014
                     g.DrawString(MyD(i1).Title, MOD_DrawDeepEX2D.MyFontSmall, MyClr, myPIY1 + 5, MyPIY)
                     MyPIY = MyPIY + MOD_DrawDeepEX2D.MyFontSmall.GetHeight(g) * 1.2
                 Next
+                MyRefFont.Dispose()
+                MyClr.Dispose()
+                MyClrB.Dispose()
 
             End Sub
 
@@ -386,11 +390,12 @@ Namespace DEEPEX2014
                     If DD.MarkStyle > 7 Then DD.MarkStyle = 1
                     If DD.MarkStyle = 0 Then DD.MarkStyle = 1
                     Dim i4 As Integer = ((ii - il) + 1)
-                    ' The fill colour comes from the KnownColor value (ii - il) + 1 and replaces
-                    ' the BackColor set in the range branch. Only the pen keeps the range colour,
+                    ' When (ii - il) + 1 is a defined KnownColor, the fill takes that colour and
+                    ' replaces the BackColor set in the range branch; otherwise the fill keeps the
+                    ' range colour. The pen always keeps the range colour,
                     ' so the mark outline is the same for every equation in a category while the
                     ' fill changes per equation.
-                    DD.BackColor = System.Drawing.Color.FromKnownColor(i4)
+                    If [Enum].IsDefined(GetType(KnownColor), i4) Then DD.BackColor = System.Drawing.Color.FromKnownColor(i4)
                     DD.MyFillBrush = New SolidBrush(DD.BackColor)
                     EQL.Add(DD)
                 Next
@@ -610,8 +615,9 @@ Namespace DEEPEX2014
                                 Yp = Yo + (MyG.Ymax - ss1.z) * MyG.ScaleY
                                 ii = EQREF.IndexOf(ss1.EquationReference)
 
-                                Dim MyGraphPath As New GraphicsPath
+                                Dim MyGraphPath As GraphicsPath
                                 DrawSimpleMark(gr, Xp, Yp, MyDS(ii).MarkStyle, MyDS(ii).UseBackColor, MyDS(ii).MarkSize, MyDS(ii).MyPen, MyDS(ii).MyFillBrush, MyGraphPath)
+                                MyGraphPath.Dispose()
 
                                 If Show_PointValues = True Then
                                     Dim v1 As Double = Math.Round(ss1.VAL, 3)
