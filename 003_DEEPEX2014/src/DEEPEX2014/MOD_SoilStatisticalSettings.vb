@@ -586,6 +586,7 @@ Module MOD_SoilStatisticalSettings
                 Case Type_Density : Return MyI.UnitDS
                 Case Type_Su : Return MyI.UnitC
                 Case Type_E : Return MyI.UnitS
+                Case Type_DR : Return "%"
                 Case Type_e50 : Return " "
                 Case Type_kReese : Return MyI.UnitFSUB
                 Case Type_OCR : Return " "
@@ -727,7 +728,7 @@ Module MOD_SoilStatisticalSettings
             ' limit.
             Dim MaxValDiv As Double = DIV * (1 + Math.Round(maxVal / DIV, RoundDigits))
             'Generate "groups" for each range of values
-            For V_low = MinValDiv To MaxValDiv - DIV Step DIV
+            For V_low = MinValDiv To MaxValDiv - DIV / 2 Step DIV
                 Dim SG As New StatisticalGroup
                 SG.ValMax = V_low + DIV
                 SG.ValMin = V_low
