@@ -44,6 +44,7 @@ Public Module MOD_Soil_Equations
             S.SoilFrictionSPT_Equation = SoilFrictionSPT_Equation
             S.EstimateKoOCR_FromSPT = EstimateKoOCR_FromSPT
             S.EstimateSu_FromSPT = EstimateSu_FromSPT
+            S.EstimateE_FromSPT = EstimateE_FromSPT
             S.RANGE_PERCENT = RANGE_PERCENT
             S.CPT_AnalysisMode = CPT_AnalysisMode
         End Sub
