@@ -293,7 +293,7 @@ Module MOD_Soil_Statistical_Calculator
                                 End If
 
 
-                                Dim gamma As Double = EstimateSoilGTfromSPT(L0.SoilTypeIndex, V_In.val, Lout.MyXML, DR / 100, True, MyI.UnitSystem, MyI)
+                                Dim gamma As Double = EstimateSoilGTfromSPT(MySoils(L0.SoilTypeIndex).SoilType, V_In.val, Lout.MyXML, DR / 100, True, MyI.UnitSystem, MyI)
                                 ' A result of 0 or less means no correlation applied, so no point
                                 ' is recorded.
                                 If gamma > 0 Then
@@ -1610,7 +1610,7 @@ Module MOD_Soil_Statistical_Calculator
             Dim e50 As Double
             Dim X1 As Double = Su
             If MyU > 1 Then
-                X1 *= UnitConvert(0).c / UnitConvert(MyU - 1).c
+                X1 *= UnitConvert(MyU - 1).c / UnitConvert(0).c
             End If
 
             Dim x_pa As Double() = New Double(7) {}
