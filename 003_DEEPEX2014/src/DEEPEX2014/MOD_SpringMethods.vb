@@ -117,7 +117,7 @@ Module MOD_SpringMethods
                 RTMP = Te
                 ReleaseSpring = True
             ElseIf RTMP >= Te And RTMP < TORSTRESS0 Then
-                TOTALDEFL = -RTMP / SP.kLinA(MyN)
+                TOTALDEFL = -(TORSTRESS0 - RTMP) / (SP.bA(MyN) * LY) / SP.kLinA(MyN)
             ElseIf RTMP >= TORSTRESS0 And RTMP <= TORSTRESSP Then
                 SZERO = (SP.Sp(MyN) - SP.So(MyN)) / SP.kLinP(MyN)
 
@@ -136,7 +136,7 @@ Module MOD_SpringMethods
                     TOTALDEFL = Math.Max(R1, R2)
                 End If
 
-            ElseIf R >= TORSTRESSP Then
+            ElseIf RTMP >= TORSTRESSP Then
                 RTMP = TORSTRESSP
                 ReleaseSpring = True
             End If
