@@ -10,7 +10,7 @@ Partial Module MOD_StageClass
         ''' Appends one stage record to e in a fixed field order, so any reader must consume fields
         ''' in exactly this order and with the same version gates. Besides writing, it changes S: it
         ''' fills blank names and soil types, empty pressure tables, Nothing sub-objects and, for
-        ''' older targets, Drive_KaKoRat and WallBeamAnalysisType.
+        ''' older targets, Drive_KaKoRat.
         ''' </summary>
         Public Sub StageToString(ByRef e As String, ByRef S As Stage, ByRef DIVS As String, ByRef DS As MOD_DesignSectionClass.DesignSection, ByVal MyVER As Double, ByRef OptDoNotWriteLastNewLine As Boolean)
 
@@ -395,13 +395,14 @@ LINEMADE_ER:
 
             End If
             If (MyVER >= 11.02) Then
-                e &= S.WallBeamAnalysisType & vbCrLf
-                e &= S.WallBeam_NegativeMomentPercent & vbCrLf
-                ' The clamp to at most 2 runs after the line above is written. The record holds
-                ' the unclamped value, and S keeps the clamped one.
+                ' Targets up to 11.09 get the beam type clamped to at most 2 in the record, and
+                ' S keeps its own value.
                 If (MyVER <= 11.09) Then
-                    S.WallBeamAnalysisType = Math.Min(S.WallBeamAnalysisType, 2)
+                    e &= Math.Min(S.WallBeamAnalysisType, 2) & vbCrLf
+                Else
+                    e &= S.WallBeamAnalysisType & vbCrLf
                 End If
+                e &= S.WallBeam_NegativeMomentPercent & vbCrLf
             End If
             If (MyVER >= 11.03) Then
                 e &= y5 & DIVS
