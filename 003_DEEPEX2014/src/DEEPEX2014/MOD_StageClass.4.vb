@@ -445,8 +445,8 @@ Partial Module MOD_StageClass
             ST2.over_relaxation = over_relaxation
             ST2.FE_InitialSubStepIncrement = FE_InitialSubStepIncrement
             ST2.FE_SubStepRelativeTolerance = FE_SubStepRelativeTolerance
-            ' AnalysisType is copied here in every case, whatever flags are passed in.
-            ST2.AnalysisType = AnalysisType
+            ' AnalysisType is copied unless DoNotCopyAnalysisType is set.
+            If DoNotCopyAnalysisType = False Then ST2.AnalysisType = AnalysisType
             ST2.dynaDt = dynaDt
             ST2.dynaN = dynaN
             ST2.EQanalysisType = EQanalysisType
