@@ -157,7 +157,7 @@ Public Module MOD_StageItemActive
             Dim exactpos As Integer = ItemStageActiveState.FindItemExactStageNumber(MyN, S)
             '
             Dim lastitem As Integer = S.Count - 1
-            If lastitem = 0 Then
+            If lastitem = 0 AndAlso S(0).StageNumber < MyN Then
                 'one item only is present
                 Dim itm As New ItemStageActiveState With {.ActiveState = val, .StageNumber = MyN}
                 S.Add(itm)
@@ -183,7 +183,7 @@ Public Module MOD_StageItemActive
                 'qui non c'è niente dopo quindi aggiungi all'indietro uno set default a false che viene settato a true se myn<nst
                 S = New List(Of ItemStageActiveState)
                 For i = 0 To MyN - 1
-                    Dim itm As New ItemStageActiveState With {.ActiveState = False, .StageNumber = MyN}
+                    Dim itm As New ItemStageActiveState With {.ActiveState = False, .StageNumber = i}
                     S.Add(itm)
                 Next
                 For i = MyN To MyN
@@ -230,9 +230,10 @@ Public Module MOD_StageItemActive
             'MyN is intended inclusive
             '
             Dim lastitem As Integer = S.Count - 1
-            If lastitem = 0 Then
+            If lastitem = 0 AndAlso S(0).StageNumber <= MyN Then
                 'one item only is present
                 Dim itm As New ItemStageActiveState With {.ActiveState = val, .StageNumber = 0}
+                S.Clear()
                 S.Add(itm)
                 ' A negative nStageMax means no last stage. Otherwise no closing breakpoint is
                 ' added when MyN+1 exceeds it, so val also holds for later stages. Example: MyN 3
@@ -374,16 +375,19 @@ Public Module MOD_StageItemActive
         Public Sub InsertStage(ByRef MyN As Integer)
             'cloning and inserting the state at ActiveStateATStagei
             Try
-                ' MyN is used as a list position here, not a stage number. If it is out of range,
-                ' S(MyN) throws before anything changes and S stays as it was. The clone is taken
-                ' before the shift, so it keeps the old StageNumber.
-                Dim x As ItemStageActiveState = S(MyN).Clone
+                ' MyN is a stage number. The breakpoint that applies at MyN is cloned before the
+                ' shift and placed at MyN+1, so the inserted stage keeps the state of stage MyN.
+                Dim pos As Integer = ItemStageActiveState.FindItemIndexFromStageNumber(MyN, S)
                 For Each itm In S
                     If itm.StageNumber > MyN Then
                         itm.StageNumber += 1
                     End If
                 Next
-                S.Insert(MyN, x)
+                If pos >= 0 Then
+                    Dim x As ItemStageActiveState = S(pos).Clone
+                    x.StageNumber = MyN + 1
+                    S.Insert(pos + 1, x)
+                End If
             Catch ex As Exception
 
             End Try
