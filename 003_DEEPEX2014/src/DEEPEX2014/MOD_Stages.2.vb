@@ -128,17 +128,6 @@ Partial Module MOD_Stages
         End Try
 
         Try
-
-            PointCount = DS.SupportElements.Count - 1
-            For MaxNFT = 0 To PointCount
-                DS.SupportElements.Item(MaxNFT).DeleteStage(MyN, NSTART)
-            Next MaxNFT
-
-        Catch ex As Exception
-
-        End Try
-
-        Try
             If DS.LineLoads.Count > 0 Then MOD_LineLoads.LineLoad.Delete_Stage_LineLoads(DS.LineLoads, MyN, NSTART)
         Catch ex As Exception
 
@@ -202,13 +191,6 @@ Partial Module MOD_Stages
         Try
             ' Delete Water stage info
             MODwater.Set_GroundWaterEL(DS.Staging(0).Water, MyN, NSTART, DS, 0)
-        Catch ex As Exception
-
-        End Try
-
-        ' Delete crew assignments for this stage, and renumber crew assignments
-        Try
-            MOD_ProjectManagement.Delete_StageForCrews(MOD_ProjectManagement.TEAM, MyN)
         Catch ex As Exception
 
         End Try
