@@ -68,6 +68,12 @@ Namespace DEEPEX2014
                         SP.VRfactored(iqq) = SP.VRfactored(iq2)
                         SP.VultL(iqq) = SP.VultL(iq2)
                         SP.VultR(iqq) = SP.VultR(iq2)
+                        SP.RmaxDYNAMIC(iqq) = SP.RmaxDYNAMIC(iq2)
+                        SP.RminDYNAMIC(iqq) = SP.RminDYNAMIC(iq2)
+                        SP.FxBasic(iqq) = SP.FxBasic(iq2)
+                        SP.uBottom(iqq) = SP.uBottom(iq2)
+                        SP.CapGEOcalc(iqq) = SP.CapGEOcalc(iq2)
+                        SP.CapSTRcalc(iqq) = SP.CapSTRcalc(iq2)
                     Catch ex As Exception
 
                     End Try
@@ -80,8 +86,7 @@ Namespace DEEPEX2014
                 iq2 = nST - 1
                 ReDim Preserve SP.AutoLength(iq2)
                 ' RmaxDYNAMIC, RminDYNAMIC, FxBasic, uBottom, CapGEOcalc and CapSTRcalc are
-                ' trimmed here but not shifted, so their remaining entries keep their old stage
-                ' positions.
+                ' shifted inside the Try block above and trimmed here like the others.
                 ReDim Preserve SP.RmaxDYNAMIC(iq2)
                 ReDim Preserve SP.RminDYNAMIC(iq2)
                 ReDim Preserve SP.Fx(iq2)
