@@ -33,6 +33,11 @@ Partial Module MOD_Stages
                     MyW.RES.iSUR(I) = MyW.RES.iSUR(k0)
                 Catch ex As Exception
                 End Try
+                Try
+                    MyW.PaxialBearingCap(I) = MyW.PaxialBearingCap(k0)
+                    MyW.PaxialBearingCap_DES(I) = MyW.PaxialBearingCap_DES(k0)
+                Catch ex As Exception
+                End Try
                 ' The first index is the node and the second is the stage. Only the stage column
                 ' moves, for every node from 0 to n.
                 For k = 0 To n
@@ -69,6 +74,21 @@ Partial Module MOD_Stages
                         MyW.dx(k, I) = MyW.dx(k, k0)
                         MyW.dz(k, I) = MyW.dz(k, k0)
                         MyW.an(k, I) = MyW.an(k, k0)
+                        MyW.RES.VYI(k, I) = MyW.RES.VYI(k, k0)
+                        MyW.RES.VYJ(k, I) = MyW.RES.VYJ(k, k0)
+                        MyW.RES.MYY(k, I) = MyW.RES.MYY(k, k0)
+                    Catch ex As Exception
+                    End Try
+                    Try
+                        MyW.ArchPressI(k, I) = MyW.ArchPressI(k, k0)
+                        MyW.ArchPressJ(k, I) = MyW.ArchPressJ(k, k0)
+                    Catch ex As Exception
+                    End Try
+                    Try
+                        MyW.PaxialCapCompressionGEO(k, I) = MyW.PaxialCapCompressionGEO(k, k0)
+                        MyW.PaxialCapCompressionGEO_DES(k, I) = MyW.PaxialCapCompressionGEO_DES(k, k0)
+                        MyW.PaxialCapTensionGEO(k, I) = MyW.PaxialCapTensionGEO(k, k0)
+                        MyW.PaxialCapTensionGEO_DES(k, I) = MyW.PaxialCapTensionGEO_DES(k, k0)
                     Catch ex As Exception
                     End Try
 
@@ -154,6 +174,33 @@ Partial Module MOD_Stages
                         MyW.SpRJ(k).OCR(I) = MyW.SpRJ(k).OCR(k0)
                     Catch ex As Exception
                     End Try
+                    Try
+                        MyW.SpLI(k).SaNoFriction(I) = MyW.SpLI(k).SaNoFriction(k0)
+                        MyW.SpLI(k).Sht(I) = MyW.SpLI(k).Sht(k0)
+                        MyW.SpLI(k).tf(I) = MyW.SpLI(k).tf(k0)
+                        MyW.SpLI(k).tfDES(I) = MyW.SpLI(k).tfDES(k0)
+                        MyW.SpLI(k).tfTension(I) = MyW.SpLI(k).tfTension(k0)
+                        MyW.SpLI(k).tfTensionDES(I) = MyW.SpLI(k).tfTensionDES(k0)
+                        MyW.SpLJ(k).SaNoFriction(I) = MyW.SpLJ(k).SaNoFriction(k0)
+                        MyW.SpLJ(k).Sht(I) = MyW.SpLJ(k).Sht(k0)
+                        MyW.SpLJ(k).tf(I) = MyW.SpLJ(k).tf(k0)
+                        MyW.SpLJ(k).tfDES(I) = MyW.SpLJ(k).tfDES(k0)
+                        MyW.SpLJ(k).tfTension(I) = MyW.SpLJ(k).tfTension(k0)
+                        MyW.SpLJ(k).tfTensionDES(I) = MyW.SpLJ(k).tfTensionDES(k0)
+                        MyW.SpRI(k).SaNoFriction(I) = MyW.SpRI(k).SaNoFriction(k0)
+                        MyW.SpRI(k).Sht(I) = MyW.SpRI(k).Sht(k0)
+                        MyW.SpRI(k).tf(I) = MyW.SpRI(k).tf(k0)
+                        MyW.SpRI(k).tfDES(I) = MyW.SpRI(k).tfDES(k0)
+                        MyW.SpRI(k).tfTension(I) = MyW.SpRI(k).tfTension(k0)
+                        MyW.SpRI(k).tfTensionDES(I) = MyW.SpRI(k).tfTensionDES(k0)
+                        MyW.SpRJ(k).SaNoFriction(I) = MyW.SpRJ(k).SaNoFriction(k0)
+                        MyW.SpRJ(k).Sht(I) = MyW.SpRJ(k).Sht(k0)
+                        MyW.SpRJ(k).tf(I) = MyW.SpRJ(k).tf(k0)
+                        MyW.SpRJ(k).tfDES(I) = MyW.SpRJ(k).tfDES(k0)
+                        MyW.SpRJ(k).tfTension(I) = MyW.SpRJ(k).tfTension(k0)
+                        MyW.SpRJ(k).tfTensionDES(I) = MyW.SpRJ(k).tfTensionDES(k0)
+                    Catch ex As Exception
+                    End Try
                 Next
             Next
         End If
@@ -173,9 +220,9 @@ Partial Module MOD_Stages
             ReDim Preserve MyW.WpresR(n, nOldStages)
             ReDim Preserve MyW.QpresI(n, nOldStages)
             ReDim Preserve MyW.QpresJ(n, nOldStages)
-            ' ArchPressI and ArchPressJ are not moved by the loop above, so their values stay at
-            ' the old stage index and only the last slot is dropped. The same holds for
-            ' SaNoFriction, Sht, the tf arrays, the Paxial arrays, VYI, VYJ and MYY.
+            ' ArchPressI and ArchPressJ are moved by the loop above, and here only the last slot
+            ' is dropped. The same holds for SaNoFriction, Sht, the tf arrays, the Paxial arrays,
+            ' VYI, VYJ and MYY.
             ReDim Preserve MyW.ArchPressI(n, nOldStages)
             ReDim Preserve MyW.ArchPressJ(n, nOldStages)
             ReDim Preserve MyW.SvL(n, nOldStages)
