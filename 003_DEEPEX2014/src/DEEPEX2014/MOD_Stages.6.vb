@@ -85,7 +85,7 @@ Partial Module MOD_Stages
                         ' For the last wall only the first copy is made.
                         If j < DS.GetNumberOfWalls Then
                             For i = 0 To DS.GetNumberOfStages
-                                Copy_Surface(DS.Staging(j - 1).S(i).SurfaceR, DS.Staging(j).S(i).SurfaceL)
+                                Copy_Surface(DS.Staging(j).S(i).SurfaceR, DS.Staging(j + 1).S(i).SurfaceL)
                             Next
                         End If
                     End If
@@ -169,9 +169,12 @@ Partial Module MOD_Stages
                 For i = 0 To DS.PrescribedLoads.Count - 1
                     j = DS.PrescribedLoads(i).WallIndex
                     ' Places the load at the wall's centre line. For example, X = 10 and W = 0.6
-                    ' gives 10.3. A WallIndex outside Staging throws, and the loads after it are
+                    ' gives 10.3. A WallIndex outside Staging throws, and only that load is
                     ' left unadjusted.
-                    DS.PrescribedLoads(i).X = DS.Staging(j).MyWall.X + DS.Staging(j).MyWall.W / 2.0
+                    Try
+                        DS.PrescribedLoads(i).X = DS.Staging(j).MyWall.X + DS.Staging(j).MyWall.W / 2.0
+                    Catch ex As Exception
+                    End Try
                 Next
             End If
         Catch ex As Exception
