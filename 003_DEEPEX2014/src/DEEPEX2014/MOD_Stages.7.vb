@@ -40,8 +40,8 @@ Partial Module MOD_Stages
             ' front face (wall X) and a negative one uses the back face (X + Ww + Lww). EndOfPile
             ' uses the reverse.
             cosBeta = Cos(SP(i).Angle * PI / 180.0)
-            ' k and L were read before this reset. Only later reads of SP(i).WallIndex see wall 0.
-            If SP(i).WallIndex < 0 And SP(i).WallIndexEnd < 0 Then SP(i).WallIndex = 0
+            ' L was read before this reset. k and later reads of SP(i).WallIndex see wall 0.
+            If SP(i).WallIndex < 0 And SP(i).WallIndexEnd < 0 Then SP(i).WallIndex = 0 : k = 0
 
             Dim AnchorLevel As Double
             Dim AnchoLevelWallEnd As Double
@@ -341,10 +341,10 @@ Partial Module MOD_Stages
                                     If DS.Staging(SP(i).WallIndex).MyWall.UseRT_Wall And DS.Staging(SP(i).WallIndexEnd).MyWall.UseRT_Wall Then
                                         Dim CloX As Double()
 
-                                        Dim ok As Boolean = Inter_ClosedPath_MultiYatX(DS.Staging(SP(i).WallIndex).RT_Wal.X, DS.Staging(SP(i).WallIndex).RT_Wal.Y, CloX, SP(i).Z, True)
+                                        Dim ok As Boolean = Inter_ClosedPath_MultiYatX(DS.Staging(SP(i).WallIndex).RT_Wal.Y, DS.Staging(SP(i).WallIndex).RT_Wal.X, CloX, SP(i).Z, True)
                                         If ok And CloX IsNot Nothing Then SP(i).X = Array_FindMax(CloX)
                                         ok = False
-                                        ok = Inter_ClosedPath_MultiYatX(DS.Staging(SP(i).WallIndexEnd).RT_Wal.X, DS.Staging(SP(i).WallIndexEnd).RT_Wal.Y, CloX, SP(i).Z, True)
+                                        ok = Inter_ClosedPath_MultiYatX(DS.Staging(SP(i).WallIndexEnd).RT_Wal.Y, DS.Staging(SP(i).WallIndexEnd).RT_Wal.X, CloX, SP(i).Z, True)
                                         If ok And CloX IsNot Nothing Then SP(i).Lfree = Array_FindMin(CloX) - SP(i).X
                                     End If
                                 Case eSupport.EndOfAnchor
@@ -546,7 +546,7 @@ RECHECK:
                     S(i).X2 = DS.Staging(kW).MyWall.X
 
                 End If
-                If S(i).X1 > DS.Staging(kW).MyWall.X + DS.Staging(kW).MyWall.W And S(i).x(1) < DS.Staging(kW).MyWall.X Then
+                If S(i).X1 < DS.Staging(kW).MyWall.X + DS.Staging(kW).MyWall.W And S(i).x(1) > DS.Staging(kW).MyWall.X + DS.Staging(kW).MyWall.W Then
                     S(i).X1 = DS.Staging(kW).MyWall.X + DS.Staging(kW).MyWall.W
 
                 End If
