@@ -468,9 +468,9 @@ Partial Module MOD_Stages
             ' passes under the left edge.
             z = Y0 + m * (ST.SurfaceL(0).X - X0)
             If ST.SurfaceL(0).Y > z Then
-                ' A line rising to the right falls further to the left, so it never reaches the
-                ' level ground beyond the edge.
-                If m > 0 Then Return False
+                ' A line rising to the right falls further to the left, and a level line stays
+                ' below it, so neither reaches the level ground beyond the edge.
+                If m >= 0 Then Return False
                 found = True
                 yi2 = ST.SurfaceL(0).Y
                 ' The hit lies on the level extension of the outer left point. Example: X0 0, Y0
@@ -499,7 +499,7 @@ Partial Module MOD_Stages
             ' Mirror of the left case at the last right point; a falling line cannot reach the
             ' level ground past the right edge.
             If ST.SurfaceR(b).Y > z Then
-                If m < 0 Then Return False
+                If m <= 0 Then Return False
                 found = True
                 yi2 = ST.SurfaceR(b).Y
                 xint2 = (yi2 - Y0) / m + X0
@@ -564,7 +564,7 @@ Partial Module MOD_Stages
                                     t3 = (Xground(a + 1) - Xground(a)) / (Zground(a + 1) - Zground(a))
                                     xint2 = Xground(a) + t3 * (Y0 - Zground(a))
                                 Else
-                                    xint2 = Zground(a) + t1 * (Y0 - Zground(a))
+                                    xint2 = Xground(a)
                                 End If
 
                             End If
