@@ -306,8 +306,8 @@ Partial Module MOD_Stages
                         Flag = True
                         Ycross = Zground(L)
                         Xcross = ((Ycross - Y0) / m) + X0
-                        iP1 = 0
-                        iP2 = 1
+                        iP1 = L
+                        iP2 = L - 1
 
                     End If
                 Else
@@ -318,7 +318,7 @@ Partial Module MOD_Stages
                         Y2 = Zground(i)
                         Flag = LinesIntersect(X0, Y0, m, X2, Y2, X1, Y1, Xcross, Ycross)
                         If Flag = True Then
-                            iP1 = i - 1
+                            iP1 = i + 1
                             iP2 = i
                             Exit For
                         Else
