@@ -130,8 +130,8 @@ Partial Public Module MOD_Stages
             MySP(i).AutoLength(MyN) = MySP(i).AutoLength(MyPrevStage)
             MySP(i).WL(MyN) = MySP(i).WL(MyPrevStage)
 
-            MySP(i).ThermalE(MyN) = MySP(i).ThermalE(MyN)
-            MySP(i).Temperature(MyN) = MySP(i).Temperature(MyN)
+            MySP(i).ThermalE(MyN) = MySP(i).ThermalE(MyPrevStage)
+            MySP(i).Temperature(MyN) = MySP(i).Temperature(MyPrevStage)
             MySP(i).TreatSlabAsPlug(MyN) = MySP(i).TreatSlabAsPlug(MyPrevStage)
             MySP(i).PaccidentH(MyN) = MySP(i).PaccidentH(MyPrevStage)
             MySP(i).PaccidentY(MyN) = MySP(i).PaccidentY(MyPrevStage)
