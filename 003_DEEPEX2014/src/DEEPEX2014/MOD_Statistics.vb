@@ -35,11 +35,11 @@ Module MOD_Statistics
         UB = VAL.GetUpperBound(0)
 
         For I = 0 To UB
-            ' Sqrt(Pow(Abs(d), 2)) equals Abs(d), so this sums absolute deviations. The result is
-            ' the mean absolute deviation about the average, divided by N rather than N - 1.
-            Sum = Sum + Math.Sqrt(Math.Pow(Math.Abs(VAL(I) - Mean), 2))
+            ' This sums squared deviations. The result is the square root of their mean about the
+            ' average, divided by N rather than N - 1.
+            Sum = Sum + Math.Pow(VAL(I) - Mean, 2)
         Next
-        GetStandardDeviation = Sum / (UB + 1)
+        GetStandardDeviation = Math.Sqrt(Sum / (UB + 1))
 
     End Function
     Public Function GetStandardDeviation(ByRef VAL As List(Of Double)) As Double
@@ -51,11 +51,11 @@ Module MOD_Statistics
         UB = VAL.Count - 1
 
         For I = 0 To UB
-            ' Same sum as the array version: the result is the mean absolute deviation, divided by
-            ' the count.
-            Sum = Sum + Math.Sqrt(Math.Pow(Math.Abs(VAL(I) - Mean), 2))
+            ' Same sum as the array version: the result is the square root of the mean squared
+            ' deviation, divided by the count.
+            Sum = Sum + Math.Pow(VAL(I) - Mean, 2)
         Next
-        GetStandardDeviation = Sum / (UB + 1)
+        GetStandardDeviation = Math.Sqrt(Sum / (UB + 1))
 
     End Function
     'yPROP = The proportion
@@ -65,14 +65,14 @@ Module MOD_Statistics
     Public Function FindX_NormalDist(ByRef mean1 As Double, ByRef SDEV As Double, yPROP As Double) As Double
         'mean1 is the mean value. SDEV is the standard deviation.
         'yPROP is the proportion.
-        'For proportions up to 0.5: x = mean1 - SQRT(-2 * SDEV * ln(P * SQRT(2 * PI))).
-        'For larger proportions the root is added to the mean value.
+        'For proportions up to 0.5: x = mean1 - SDEV * SQRT(2) * inverf(1 - 2 * P).
+        'For larger proportions the offset is added to the mean value.
         'Make sure that the input value is not more than 1 And more than 0.
         yPROP = Math.Min(Math.Max(yPROP, 0.0000000001), 1.0#)
         If yPROP <= 0.5 Then
-            FindX_NormalDist = mean1 - Math.Sqrt(-2.0# * SDEV * Math.Log(yPROP * Math.Sqrt(2 * Math.PI)))
+            FindX_NormalDist = mean1 - SDEV * Math.Sqrt(2) * CDbl(inverf(1 - 2 * yPROP))
         Else
-            FindX_NormalDist = mean1 + Math.Sqrt(-2.0# * SDEV * Math.Log(yPROP * Math.Sqrt(2 * Math.PI)))
+            FindX_NormalDist = mean1 + SDEV * Math.Sqrt(2) * CDbl(inverf(2 * yPROP - 1))
         End If
 
     End Function
@@ -304,11 +304,14 @@ Module MOD_Statistics
 
                 Next
             End If
+            MyPATH.Dispose()
 
 
 
         Catch ex As Exception
 
+        Finally
+            MyB.Dispose()
         End Try
     End Sub
     Public Sub DrawStatisticalGraphCompleteForReports(ByRef g As Graphics, ByRef TypeGraph As Integer, ByRef MyWidth As Integer, ByRef MyHeight As Integer, VAL() As Double, ByRef LIML() As Double, ByRef LIMU() As Double,
@@ -540,7 +543,7 @@ Module MOD_Statistics
         If M1 >= 0 Then
             If nXI > 2 Then
                 VMAX = (Int(VMAX / 0.1)) * 0.1 + 0.1
-                VMIN = (Int(VMIN / 0.1))
+                VMIN = (Int(VMIN / 0.1)) * 0.1
             End If
 
             'BASED ON X
