@@ -164,11 +164,11 @@ Partial Module MOD_SteelBeamCalculator
                         StrTemp = "c= 1, Eq. F2-8A"
                         MyCalc.Add("<row><c><x v='" & StrTemp & "'/></c></row>")
                     End If
-                    J1 = 1 + 6.76 * (0.7 * MyS.Fy * MyS.Sxx * ho / (MyS.E * MyS.J * Co))
+                    J1 = 1 + 6.76 * (0.7 * MyS.Fy * MyS.Sxx * ho / (MyS.E * MyS.J * Co)) ^ 2
                     J1 = (1 + J1 ^ 0.5) ^ 0.5
                     Lr = 1.95 * rts * (MyS.E / (0.7 * MyS.Fy)) * ((MyS.J * Co) / (MyS.Sxx * ho)) ^ 0.5 * J1
                     Lr = Lr / 12
-                    MyCalc.Add("<row><c><x v='L'/><s v='r'/><x v='= 1.95 r'/><s v='ts'/></c><f v='0'><n><x v='E'/><s v='steel'/></n><d><x v='0.7 F'/><s v='y'/></d></f><f v='1'><n><x v='        J c'/></n><d><x v='S'/><s v='xx'/><x v='h'/><s v='o'/></d></f><c><x v='[1+(1+6.76'/></c><f v='0'><n><x v='0.7 F'/><s v='y'/><x v='S'/><s v='xx'/><x v='h'/><s v='o'/></n><d><x v='E'/><s v='steel'/><x v='J c'/></d></f><c><x v=')'/><e v='0.5'/></c><c><x v=']'/><e v='0.5'/></c><c><x v=' = " & Math.Round(Lr, 2) & "ft, Eq. F2-6'/></c></row>")
+                    MyCalc.Add("<row><c><x v='L'/><s v='r'/><x v='= 1.95 r'/><s v='ts'/></c><f v='0'><n><x v='E'/><s v='steel'/></n><d><x v='0.7 F'/><s v='y'/></d></f><f v='1'><n><x v='        J c'/></n><d><x v='S'/><s v='xx'/><x v='h'/><s v='o'/></d></f><c><x v='[1+(1+6.76('/></c><f v='0'><n><x v='0.7 F'/><s v='y'/><x v='S'/><s v='xx'/><x v='h'/><s v='o'/></n><d><x v='E'/><s v='steel'/><x v='J c'/></d></f><c><x v=')'/><e v='2'/></c><c><x v=')'/><e v='0.5'/></c><c><x v=']'/><e v='0.5'/></c><c><x v=' = " & Math.Round(Lr, 2) & "ft, Eq. F2-6'/></c></row>")
                     ' When Lb is at or below Lp neither branch runs, and Mn keeps the Mp set
                     ' above.
                     If MyB.Lb > Lp And MyB.Lb <= Lr Then
@@ -209,11 +209,11 @@ Partial Module MOD_SteelBeamCalculator
                     Select Case fl
                         Case 1 'Non-compact flange
                             'Eq. F3-1
-                            Mn2 = MyB.Cb * (Mp - (Mp - 0.7 * MyS.Fy * MyS.Sxx) * ((Lamdaweb - LamdaP) / (LamdaR - LamdaP)))
+                            Mn2 = (Mp - (Mp - 0.7 * MyS.Fy * MyS.Sxx) * ((Lamdaweb - LamdaP) / (LamdaR - LamdaP)))
                             StrTemp = "Non-compact flange, EQ. F3-1 applies."
                             MyCalc.Add("<row><c><x v='" & StrTemp & "'/></c></row>")
-                            StrTemp = "Mn2=  Cb (Mpx - (Mpx - 0.7 Fy Sxx)  (" & GREEK_Lamda & " - " & GREEK_Lamda & "p/(" & GREEK_Lamda & "r - " & GREEK_Lamda & "p)= " & Math.Round(Mn2, 2) & "k-in,  EQ. F3-1"
-                            MyCalc.Add("<row><c><x v='M'/><s v='n2'/><x v='= Cb [M'/><s v='p'/><x v=' - (M'/><s v='p'/><x v=' - 0.7 F'/><s v='y'/><x v='S'/><s v='xx'/><x v=')'/></c><f v='0'><n><x v='" & GREEK_Lamda & "'/><x v=' - " & GREEK_Lamda & "'/><s v='p'/></n><d><x v='" & GREEK_Lamda & "'/><s v='r'/><x v='- " & GREEK_Lamda & "'/><s v='p'/></d></f><c><x v=']= " & Math.Round(Mn2, 2) & "k-in, Eq. F3-1'/></c></row>")
+                            StrTemp = "Mn2=  Mpx - (Mpx - 0.7 Fy Sxx)  (" & GREEK_Lamda & " - " & GREEK_Lamda & "p/(" & GREEK_Lamda & "r - " & GREEK_Lamda & "p)= " & Math.Round(Mn2, 2) & "k-in,  EQ. F3-1"
+                            MyCalc.Add("<row><c><x v='M'/><s v='n2'/><x v='= [M'/><s v='p'/><x v=' - (M'/><s v='p'/><x v=' - 0.7 F'/><s v='y'/><x v='S'/><s v='xx'/><x v=')'/></c><f v='0'><n><x v='" & GREEK_Lamda & "'/><x v=' - " & GREEK_Lamda & "'/><s v='p'/></n><d><x v='" & GREEK_Lamda & "'/><s v='r'/><x v='- " & GREEK_Lamda & "'/><s v='p'/></d></f><c><x v=']= " & Math.Round(Mn2, 2) & "k-in, Eq. F3-1'/></c></row>")
                             MyEQ = "AISC 3601-10: F3-1"
                         Case 2 'Slender flange
                             StrTemp = "Flange is slender, EQ. F3-2 applies."
@@ -308,7 +308,7 @@ Partial Module MOD_SteelBeamCalculator
                         MyCalc.Add("<row><c><x v='" & StrTemp & "'/></c></row>")
                         Mn2 = MyB.Cb * (Rpc * My1 - (Rpc * My1 - F_L * MyS.Sxx) * (MyB.Lb - Lp) / (Lr - Lp))
                         StrTemp = "Mn2= Cb (Rpc x Myc - (Rpc x Myc - FL x Sxx) x (Lb - Lp)/(Lr - Lp))= " & Math.Round(Mn2, 2) & "ksi, Eq. F4-2"
-                        MyCalc.Add("<row><c><x v='M'/><s v='n2'/><x v='= Cb [R'/><s v='pc'/><x v='M'/><s v='yc'/><x v=' - (R'/><s v='pc'/><x v=' M'/><s v='yc'/><x v=' - F'/><s v='L'/><x v='S'/><s v='xx'/><x v=')'/></c><f v='0'><n><x v='L'/><s v='b'/><x v=' - L'/><s v='p'/></n><d><x v='L'/><s v='r'/><x v='- L'/><s v='p'/></d></f><c><x v=']= " & Math.Round(Mn, 2) & "k-in, Eq. F4-2'/></c></row>")
+                        MyCalc.Add("<row><c><x v='M'/><s v='n2'/><x v='= Cb [R'/><s v='pc'/><x v='M'/><s v='yc'/><x v=' - (R'/><s v='pc'/><x v=' M'/><s v='yc'/><x v=' - F'/><s v='L'/><x v='S'/><s v='xx'/><x v=')'/></c><f v='0'><n><x v='L'/><s v='b'/><x v=' - L'/><s v='p'/></n><d><x v='L'/><s v='r'/><x v='- L'/><s v='p'/></d></f><c><x v=']= " & Math.Round(Mn2, 2) & "k-in, Eq. F4-2'/></c></row>")
                         ' The label is set before Math.Min overwrites Mn, so the comparison is
                         ' against the previous governing value. Swapping these two lines would
                         ' stop the label from ever changing.
@@ -339,7 +339,7 @@ Partial Module MOD_SteelBeamCalculator
                     If fl = 1 Then 'Flange is non-compact, examine eq F4-12
                         StrTemp = "Flange is non-compact, examine equation F4-13"
                         MyCalc.Add("<row><c><x v='" & StrTemp & "'/></c></row>")
-                        Mn3 = Rpc * My1 - (Rpc * My1 - F_L * MyS.Sxx) * ((Lamdaweb - LamdaP) / (LamdaR - LamdaP))
+                        Mn3 = Rpc * My1 - (Rpc * My1 - F_L * MyS.Sxx) * ((Lamdaf - LamdaP) / (LamdaR - LamdaP))
                         MyCalc.Add("<row><c><x v='M'/><s v='n3'/><x v='= R'/><s v='pc'/><x v='M'/><s v='yc'/><x v=' - (R'/><s v='pc'/><x v=' M'/><s v='yc'/><x v=' - F'/><s v='L'/><x v='S'/><s v='xx'/><x v=')'/></c><f v='0'><n><x v='" & GREEK_Lamda & "'/><x v=' - " & GREEK_Lamda & "'/><s v='p'/></n><d><x v='" & GREEK_Lamda & "'/><s v='r'/><x v='- " & GREEK_Lamda & "'/><s v='p'/></d></f><c><x v='= " & Math.Round(Mn3, 2) & "k-in, Eq. F4-12'/></c></row>")
                         If Mn3 < Mn Then MyEQ = "AISC 360-10: EQ. F4-13"
                         Mn = Math.Min(Mn, Mn3)
@@ -356,7 +356,7 @@ Partial Module MOD_SteelBeamCalculator
                         kc = Math.Min(kc, 0.76)
                         StrTemp = "Kc = " & Math.Round(kc, 3)
                         MyCalc.Add("<row><c><x v='" & StrTemp & "'/></c></row>")
-                        Mn3 = 0.9 * MyS.E * MyS.Sxx * kc / (Lamdaweb ^ 2)
+                        Mn3 = 0.9 * MyS.E * MyS.Sxx * kc / (Lamdaf ^ 2)
                         StrTemp = "Mn3= 0.9 E Sxx Kc/" & GREEK_Lamda & "^2= " & Math.Round(Mn3, 2) & "k-in, Eq. F4-13"
                         MyCalc.Add("<row><c><x v='" & StrTemp & "'/></c></row>")
                         If Mn3 < Mn Then MyEQ = "AISC 360-10: EQ. F4-14"
@@ -545,7 +545,7 @@ Partial Module MOD_SteelBeamCalculator
                     If Mn > Mp Then
                         Mn = Math.Min(Mn, Mp)
                         StrTemp = "But smaller than Mp, Mn= " & Math.Round(Mn, 3) & "k-in"
-                        MyCalc.Add("<row><c>< x v='" & StrTemp & "'/></c></row>")
+                        MyCalc.Add("<row><c><x v='" & StrTemp & "'/></c></row>")
                     End If
                 ElseIf Lamdaweb > LamdaR And Lamdaweb <= LamdaS Then 'Eq F8-4
                     ' Beyond LamdaR, the stress 0.33 E/(D/t) times Sxx governs, also capped at Mp.
@@ -606,7 +606,7 @@ Partial Module MOD_SteelBeamCalculator
                         ' The effective width can never exceed the flange width used for
                         ' classification.
                         beff = Math.Min(beff, (MyS.bf - 2 * MyS.tw))
-                        Ieff = 2 * (beff * (MyS.tf ^ 3) / 12 + beff * MyS.tf * ((MyS.D / 2 - MyS.tf / 2) ^ 2))
+                        Ieff = 2 * ((MyS.bf - 2 * MyS.tw - beff) * (MyS.tf ^ 3) / 12 + (MyS.bf - 2 * MyS.tw - beff) * MyS.tf * ((MyS.D / 2 - MyS.tf / 2) ^ 2))
                         ' Here Sxx is a local value: Ixx less Ieff, divided by half the depth.
                         ' MyS.Sxx stays unchanged.
                         Sxx = (MyS.Ixx - Ieff) / (MyS.D / 2)
