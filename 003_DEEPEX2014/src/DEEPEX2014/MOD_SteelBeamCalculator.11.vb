@@ -33,9 +33,10 @@ Partial Module MOD_SteelBeamCalculator
                 MyCalc.Add("<row>" & "<c><x v='" & "Residual stress F" & "'/><s v='yr'/><x v='= '/>" & "</c>" & "<c><x v='" & Math.Round(Fr, 2) & "ksi" & "'/></c>" & "</row>")
                 MyCalc.Add("<row>" & "<c><x v='" & "F" & "'/><s v='L'/><x v='= F'/><s v='y'/><x v='- F'/><s v='yr'/>" & "</c>" & "<c><x v='= " & Math.Round(Fl, 2) & "ksi" & "'/></c>" & "</row>")
 
-                ' The ratio uses the full flange width over thickness, and frl and lambdaPF are
-                ' compared against that same ratio.
-                BF_Tf = MyS.bf / MyS.tf
+                ' The ratio uses half the flange width over thickness (a channel's full width),
+                ' and frl and lambdaPF are compared against that same ratio.
+                BF_Tf = MyS.bf / (2 * MyS.tf)
+                If MyS.Type = 3 Then BF_Tf = MyS.bf / MyS.tf
                 ' With E 29000 and Fy 50, frl is 0.38 x 24.08 = 9.15 and lambdaPF is the root of
                 ' 29000/40, 26.9.
                 frl = 0.38 * (MyS.E / (MyS.Fy)) ^ 0.5
@@ -134,7 +135,7 @@ Partial Module MOD_SteelBeamCalculator
             ' HSS sections
 
             If MyS.Type = 2 Then
-                Mrx = MyS.Fy * MyS.Zxx
+                Mrx = MyS.Fy * MyS.Zyy
                 Mny1 = Mrx
                 MyEQ = "AISC 360-10: EQ. F7-1"
                 ' The flat flange width is D less two wall thicknesses. Fy 46 and E 29000 give
@@ -174,12 +175,12 @@ Partial Module MOD_SteelBeamCalculator
                     Case 2
                         Dim bef As Double
                         ' The effective width is capped at the flat width Lamda. Ie is the inertia
-                        ' of two strips howe wide and tw thick, centred half a wall in from each
+                        ' of two strips Lamda less howe wide and tw thick, centred half a wall in from each
                         ' face. It is taken out of Iyy, and the rest is divided by half of D to
                         ' give an effective modulus.
                         Dim howe = 1.92 * MyS.tw * Math.Sqrt(MyS.E / MyS.Fy) * (1 - (0.38 / BF_Tf) * Math.Sqrt(MyS.E / MyS.Fy))
                         howe = Math.Min(howe, Lamda)
-                        Dim Ie = 2 * ((howe * MyS.tw ^ 3 / 12) + (howe * MyS.tw * (0.5 * MyS.D - 0.5 * MyS.tw) ^ 2))
+                        Dim Ie = 2 * (((Lamda - howe) * MyS.tw ^ 3 / 12) + ((Lamda - howe) * MyS.tw * (0.5 * MyS.D - 0.5 * MyS.tw) ^ 2))
                         bef = (MyS.Iyy - Ie) / (0.5 * MyS.D)
                         test_Mny2 = MyS.Fy * bef
                         test_Mny2 = Math.Min(test_Mny2, Mny2)
@@ -392,7 +393,7 @@ Partial Module MOD_SteelBeamCalculator
                 TotString = TotString & "All. Compression Fa= " & Math.Round(MyB.Fa, 2) & " ksi, Eq. " & Eq & vbCrLf
             Else
                 MyB.Fa = Fa_Tens_AASHTO_ALL(MyS, MyB, MyC)
-                TotString = TotString & "All. Tension Fa= " & Math.Round(MyB.Fa, 2) & " ksi"
+                TotString = TotString & "All. Tension Fa= " & Math.Round(MyB.Fa, 2) & " ksi" & vbCrLf
             End If
             ' Eq is reused by each call, so each report line must be written right after the call
             ' that set it.
@@ -461,13 +462,11 @@ Partial Module MOD_SteelBeamCalculator
                     Else
                         WebIsCompact = 1
                     End If
-                    ' When fa/Fy exceeds 0.16, this T/tw test overwrites the flag just set, so it
-                    ' alone decides the web result.
+                    ' When fa/Fy exceeds 0.16, this T/tw test can only raise the flag just set
+                    ' to slender.
                     pl = MyS.T / MyS.tw
                     yp = 760 / (MyS.Fy ^ 0.5)
-                    If pl <= yp Then
-                        WebIsCompact = 0
-                    Else
+                    If pl > yp Then
                         WebIsCompact = 2
                     End If
                 End If
@@ -481,6 +480,9 @@ Partial Module MOD_SteelBeamCalculator
                 If pl <= yp Then
                     WebIsCompact = 0
                     FlangeIsCompact = 0
+                Else
+                    WebIsCompact = 1
+                    FlangeIsCompact = 1
                 End If
             End If
             AASHTO_ALL_IsCompact = Math.Max(WebIsCompact, FlangeIsCompact)
@@ -497,7 +499,7 @@ Partial Module MOD_SteelBeamCalculator
                 SxC = MyS.Sxx
                 ' Dividing by 1000 puts the result in the same units as Fy for the 0.55 Fy cap. Fy
                 ' 36 caps it at 19.8 ksi.
-                Fbx = 50000000 * MyB.Cb * (JAy / (SxC * LB)) * Math.Sqrt(0.722 * MyS.J / JAy + 9.87 * ((MyS.D / LB) ^ 2))
+                Fbx = 50000000 * MyB.Cb * (JAy / (SxC * LB)) * Math.Sqrt(0.772 * MyS.J / JAy + 9.87 * ((MyS.D / LB) ^ 2))
                 Fbx = Fbx / 1000
                 Fbx = Math.Min(Fbx, 0.55 * MyS.Fy)
                 MyEQ = "AASHTO-Table 10.32.1A"
