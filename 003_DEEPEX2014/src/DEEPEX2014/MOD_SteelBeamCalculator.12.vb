@@ -64,11 +64,12 @@ Partial Module MOD_SteelBeamCalculator
             MaxL = System.Math.Max(MaxL, MyB.Lb)
             MaxL = MaxL * 12  'convert To inches
             L_R = 0
-            ' Only the y-axis ratio enters L_R, floored at 0. Ky = 1, Ly = 20 ft and rY = 2.4 in
+            ' The larger of the two axis ratios enters L_R, floored at 0. Ky = 1, Ly = 20 ft and rY = 2.4 in
             ' give 100.
             L_R_Ymax = MyB.Ky * MyB.Ly * 12 / MyS.rY
             L_R_Xmax = MyB.Kx * MyB.Lx * 12 / MyS.rX
             L_R = System.Math.Max(L_R, L_R_Ymax)
+            L_R = System.Math.Max(L_R, L_R_Xmax)
 
             Dim MyFA, Cc As Double
 
@@ -320,7 +321,7 @@ Partial Module MOD_SteelBeamCalculator
             Else
                 MyB.Fa = CDbl(Fu_AASHTO_2000_LRFD_Tension(MyS))
                 MyB.Pa = MyB.Fa * MyS.A
-                Myt2 = Myt2 & "All. Tension Cap f Pn= " & Math.Round(MyB.Pa, 2) & " k"
+                Myt2 = Myt2 & "All. Tension Cap f Pn= " & Math.Round(MyB.Pa, 2) & " k" & vbCrLf
             End If
 
             MyB.MaX = MuX_AASHTO_2000_LRFD(MyS, MyB, MyL.P, MyMaxB, MyMaxbdl, MyC, EQ)
@@ -359,22 +360,22 @@ Partial Module MOD_SteelBeamCalculator
             If MyS.Type = 0 Or MyS.Type = 3 Or MyS.IsCustom Then
                 'FLANGE
                 MySP = MyS.bf / MyS.tf
-                MySP2 = 4110 / System.Math.Sqrt(MyS.Fy)
+                MySP2 = 4110 / System.Math.Sqrt(MyS.Fy * 1000)
                 If MySP <= MySP2 Then FlangeIsCompact = 0 Else FlangeIsCompact = 1
 
                 'WEB
                 MyGT = MyS.D / MyS.tw
-                MyCr = 19230 / System.Math.Sqrt(MyS.Fy)
+                MyCr = 19230 / System.Math.Sqrt(MyS.Fy * 1000)
                 If MyGT <= MyCr Then WebIsCompact = 0 Else WebIsCompact = 1
 
                 If MySP > 3 * MySP2 / 4 And MyGT > 3 * MyCr / 4 Then
                     LAMDA2 = MyGT + 4.68 * MySP
-                    LAMDA3 = 33650 / System.Math.Sqrt(MyS.Fy)
+                    LAMDA3 = 33650 / System.Math.Sqrt(MyS.Fy * 1000)
                     If LAMDA2 > LAMDA3 Then
                         ' Fmax is only written when both ratios exceed three quarters of their
                         ' limits and the combined slenderness passes LAMDA3. Otherwise MyS keeps
                         ' its earlier Fmax, which MuX uses as a cap and as the compact stress.
-                        MyS.Fmax = (33650 / LAMDA2) ^ 2               'EQ. 10-101
+                        MyS.Fmax = (33650 / LAMDA2) ^ 2 / 1000               'EQ. 10-101
                         MyS.Fmax = System.Math.Min(MyS.Fy, MyS.Fmax)
                     End If
                 End If
@@ -387,9 +388,9 @@ Partial Module MOD_SteelBeamCalculator
 
                 MySP = MyS.D / MyS.tP
                 LAMDA2 = 0.11 * MyS.E / MyS.Fy
-                If MySP <= LAMDA2 Then
+                If MySP > LAMDA2 Then
 
-                    ' The plain flags become 1 when D/t is within 0.11E/Fy and stay 0 otherwise.
+                    ' The plain flags become 1 when D/t exceeds 0.11E/Fy and stay 0 otherwise.
                     ' With E = 29000 and Fy = 50 the limit is 63.8.
                     WebIsCompact = 1
                     FlangeIsCompact = 1
@@ -549,6 +550,7 @@ Partial Module MOD_SteelBeamCalculator
                         Else
                             MyEQ = "AASHTO 2000 Strength Non Compact: Eq. 10-99"
                         End If
+                        Mu = Mu / 1000
                     End If
                 ElseIf MyB.Lb * 12 > 20000000 * MyS.bf * MyS.tf / (MyS.Fy * MyS.D) Or MyS.bf / MyS.tf > 24 Or MyS.tw < MyS.D / 150 And Iyc / MyS.Iyy >= 0.1 And Iyc / MyS.Iyy <= 0.9 Then
                     Dref = MyS.D / 2
@@ -569,7 +571,7 @@ Partial Module MOD_SteelBeamCalculator
                     MR = 0
                     If Dc / MyS.tw <= Cw / Math.Sqrt(MyS.Fy) Then
                         ' Capped at the yield moment Sxx·Fy.
-                        MR = 91000000 * MyB.Cb * (Iyc / (MyB.Lb * 12)) * Math.Sqrt(0.772 * MyS.J / Iyc + 9.87 * (MyS.D / (MyB.Lb * 12) ^ 2))
+                        MR = 91000000 * MyB.Cb * (Iyc / (MyB.Lb * 12)) * Math.Sqrt(0.772 * MyS.J / Iyc + 9.87 * (MyS.D / (MyB.Lb * 12)) ^ 2)
                         MR = Math.Min(MR, MyS.Sxx * MyS.Fy)
                         MyEQ = "AASHTO 2000 Strength: Eq. 10-103c"
                     Else
@@ -596,7 +598,7 @@ Partial Module MOD_SteelBeamCalculator
                         RB = Math.Max(RB, 0)
                     End If
 
-                    Mu = MR * RB
+                    Mu = MR * RB / 1000
                     MyEQ = MyEQ & ", & 10-103a"
                 End If
 
@@ -670,15 +672,15 @@ Partial Module MOD_SteelBeamCalculator
                 MyEQ = "LRFD 3rd: Mny = Mpz Lamda < LamdaP"
 
                 'LOCAL FLANGE BUCKLING
-                If LAMDA2 < LAMDA <= LAMDA3 Then
+                If LAMDA > LAMDA2 Then
                     Mn = MyB.Cb * (Mp - (Mp - Mpy) * (LAMDA - LAMDA2) / (LAMDA3 - LAMDA2))
-                    If Mn < Bmu Then
+                    If LAMDA <= LAMDA3 And Mn < Bmu Then
                         MyEQ = "LRFD 3rd: Eq. Mny A-F1-2 Local Flange Buckling"
                         Bmu = Mn
                     End If
                     If LAMDA > LAMDA3 Then
                         Fcr = (0.69 * MyS.E) / (LAMDA ^ 2)
-                        Mn = Fcr * MyS.Sxx
+                        Mn = Fcr * MyS.Syy
                         If Mn < Bmu Then
                             MyEQ = "LRFD 3rd: Eq. Mny A-F1-4 Local Flange Buckling"
                             Bmu = Mn
@@ -691,7 +693,7 @@ Partial Module MOD_SteelBeamCalculator
                     LAMDA = (MyS.D - 2 * MyS.k) / MyS.tw
                     LAMDA2 = 3.76 * (MyS.E / MyS.Fy) ^ 0.5
                     LAMDA3 = 5.7 * (MyS.E / Fytop_flange) ^ 0.5
-                    If LAMDA2 < LAMDA <= LAMDA3 Then
+                    If LAMDA2 < LAMDA And LAMDA <= LAMDA3 Then
                         Mn = MyB.Cb * (Mp - (Mp - Mpy) * (LAMDA - LAMDA2) / (LAMDA3 - LAMDA2))
                         If Mn < Bmu Then
                             MyEQ = "LRFD 3rd: Eq. MnX A-F1-2 Local Web Buckling"
