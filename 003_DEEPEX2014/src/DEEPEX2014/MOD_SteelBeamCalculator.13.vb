@@ -181,7 +181,7 @@ Partial Module MOD_SteelBeamCalculator
                     ToCheck.Add(2)
                 Case SteelShape.I_Beam_Single
                     ToCheck.Add(0)
-                Case SteelShape.PipeSection
+                Case SteelShape.PipeSection, SteelShape.Solid_Round_Bar
                     ToCheck.Add(0)
                 Case SteelShape.Corona
                     ToCheck.Add(0)
