@@ -215,8 +215,8 @@ Partial Module MOD_SteelBeamCalculator
             ' Example: ry 2 with E 29000 and Fy 50 gives 1.76 * 2 * 24.08 = 84.8.
             Dim Lp As Double = 1.76 * s.rY * Math.Sqrt(s.E / s.Fy)
             MyXML.MyRow.Add("<row><c><x v='L'/><s v='rp'/><x v='= 1.76 ry '/></c><f v='1'><n><x v='Kc E'/><s v='s'/></n><d><x v='f'/><s v='yr'/></d></f><c><x v=' = " & Math.Round(Lp, 3) & ", Eq. 6.12.2.2.5-7'/></c></row>")
-            Dim rts As Double = ((s.Iyy * s.Cw) ^ 0.5) / s.Sxx
-            MyXML.Add_SimpleEqual("r", "ts", "(Iyy Cw)^0.5/Sxx = " & Math.Round(rts, 3), "in, Eq. 6.12.2.2.5-9")
+            Dim rts As Double = (((s.Iyy * s.Cw) ^ 0.5) / s.Sxx) ^ 0.5
+            MyXML.Add_SimpleEqual("r", "ts", "((Iyy Cw)^0.5/Sxx)^0.5 = " & Math.Round(rts, 3), "in, Eq. 6.12.2.2.5-9")
             ' ho is the distance between flange centroids, taken as D - tf.
             Dim ho As Double = (s.D - s.tf)
             MyXML.Add_TwoParameterSubtract("h", "o", "D", "", "t", "f", Math.Round(ho, 3), "in")
@@ -226,11 +226,11 @@ Partial Module MOD_SteelBeamCalculator
             Dim Mp As Double = s.Fy * s.Zxx
             Dim Lr As Double
             Dim Fcr As Double
-            Fcr = 1 - 6.76 * ((0.7 * s.E * s.Sxx * ho) / (s.E * s.J * C))
-            MyXML.Add_SimpleEqual("val", "1", "1 - 6.76 (0.7 E Sxx ho /(E J c)))", "= " & Math.Round(Fcr, 3))
+            Fcr = 1 + 6.76 * ((0.7 * s.Fy * s.Sxx * ho) / (s.E * s.J * C)) ^ 2
+            MyXML.Add_SimpleEqual("val", "1", "1 + 6.76 (0.7 Fy Sxx ho /(E J c))^2", "= " & Math.Round(Fcr, 3))
             MyXML.Add_TwoParameterMultiply("M", "p", "f", "y", "Z", "xx", Math.Round(Mp, 3), "k-in")
-            Lr = 1.95 * rts * (s.E / (0.7 * s.Fy)) * ((s.J / (s.Sxx * ho)) ^ 0.5) * (1 + (Fcr) ^ 0.5) ^ 0.5
-            MyXML.Add_SimpleEqual("L", "r", "1.95 rts (E/(0.7 Fy)) (J/(Sxx ho))^0.5 * ((1 + (val1)^0.5))^0,5 =", Math.Round(Lr, 3) & "in, Eq. 6.12.2.2.5-8")
+            Lr = 1.95 * rts * (s.E / (0.7 * s.Fy)) * (((s.J * C) / (s.Sxx * ho)) ^ 0.5) * (1 + (Fcr) ^ 0.5) ^ 0.5
+            MyXML.Add_SimpleEqual("L", "r", "1.95 rts (E/(0.7 Fy)) (J c/(Sxx ho))^0.5 * ((1 + (val1)^0.5))^0,5 =", Math.Round(Lr, 3) & "in, Eq. 6.12.2.2.5-8")
             Dim Mnx As Double
             If (Lb <= Lr) Then
                 ' This interpolates linearly from Mp at Lp to 0.7 Fy Sxx at Lr and scales the
