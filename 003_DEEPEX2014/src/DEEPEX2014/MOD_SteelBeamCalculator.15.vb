@@ -66,13 +66,13 @@ Partial Module MOD_SteelBeamCalculator
                 ' linearly between the two limits.
                 If Lb <= Lr Then
                     ' A Cb below 1 is raised to 1 and never reduces the strength.
-                    Dim val2 As Double = Math.Max(MyB.Cb, 1) * (1 - S.Fy * S.Sxx / (Rpc * Mp) * (Lb - Lp) / (Lr - Lp))
-                    MyXML.Add_SimpleEqual("val", "2", "Cb (1 - Fy Sxx /(Rpc Myc) (Lb - Lp) / (Lr - Lp))=", Math.Round(val2, 3).ToString + " part Eq. A6.3.3-2")
-                    ' The cap at 1 keeps the inelastic result from exceeding the yield moment.
+                    Dim val2 As Double = Math.Max(MyB.Cb, 1) * (1 - (1 - Fyr * S.Sxx / (Rpc * Mp)) * (Lb - Lp) / (Lr - Lp))
+                    MyXML.Add_SimpleEqual("val", "2", "Cb (1 - (1 - Fyr Sxx /(Rpc Myc)) (Lb - Lp) / (Lr - Lp))=", Math.Round(val2, 3).ToString + " part Eq. A6.3.3-2")
+                    ' The cap at 1 keeps the inelastic result from exceeding Rpc times the yield moment.
                     val2 = Math.Min(val2, 1)
                     MyXML.Add_SimpleEqual("But one or smaller, val", "2", Math.Round(val2, 3).ToString, " ")
-                    Munx = val2 * Mp
-                    MyXML.Add_TwoParameterMultiply("M", "nc.LTB", "val", "2", "M", "yc", Math.Round(Munx, 3).ToString, "k-in, Eq. A6.3.3-2")
+                    Munx = val2 * Rpc * Mp
+                    MyXML.Add_ThreeParameterMultiply("M", "nc.LTB", "val", "2", "R", "pc", "M", "yc", Math.Round(Munx, 3).ToString, "k-in, Eq. A6.3.3-2")
                 Else
                     Dim Fcr As Double
                     Dim val3 As Double = S.D / 2 - S.tf
