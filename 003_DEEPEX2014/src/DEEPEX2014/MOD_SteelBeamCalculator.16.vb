@@ -125,20 +125,20 @@ Partial Module MOD_SteelBeamCalculator
                     Rh = 1.0
                     MyXML.Add_SimpleEqual("R", "h", Math.Round(Rh, 3), " hybrid factor=1, 6.10.1.10.1 for symmetrical sections")
 
-                    m_web = (1 - (1 - Rh * My / Mp)) * (lamda_pw - lamda_y) / (lamda_rw_web - lamda_y)
+                    m_web = 1 - (1 - Rh * My / Mp) * (lamda_pw - lamda_y) / (lamda_rw_web - lamda_y)
                     val1 = 1 - Rh * My / Mp
                     MyXML.Add_OneParameterMergeTwoParameterFraction("val", "1", "1", "", "-", "Rf M", "yce", "M", "pe", Math.Round(val1, 3), " intermediate parameter")
 
                     web_ratio = (lamda_pw - lamda_y) / (lamda_rw_web - lamda_y)
                     MyXML.Add_FractionTwoByTwo("val", "2", GREEK_Lamda, "w", "", "-" & GREEK_Lamda, "pw", "", GREEK_Lamda, "rw", "", "-" & GREEK_Lamda, "pw", "", Math.Round(web_ratio, 3), " interim parameter")
-                    MyXML.Add_TwoParameterMultiply("m", "", "(1 - val", "1", ") val", "2", Math.Round(m_web, 3), " from Eq. 6.12.2.2.c-7")
+                    MyXML.Add_TwoParameterMultiply("m", "", "1 - val", "1", " val", "2", Math.Round(m_web, 3), " from Eq. 6.12.2.2.c-7")
 
-                    ' Keeps m_web at or below 1 so that Rpc cannot exceed My/Mp times one.
+                    ' Keeps m_web at or below 1 so that Rpc cannot exceed Mp/My times one.
                     m_web = Math.Min(m_web, 1)
                     MyXML.Add_TwoParameterMinComma("m", "", "m", "", "1", "", Math.Round(m_web, 3), "")
 
-                    Rpc = m_web * My / Mp
-                    MyXML.Add_FractionSimple("R", "pc", "", "m M", "yce", "", "", "M", "pe", "", "", Math.Round(Rpc, 3), ", Eq. 6.12.2.2.c-7")
+                    Rpc = m_web * Mp / My
+                    MyXML.Add_FractionSimple("R", "pc", "", "m M", "pe", "", "", "M", "yce", "", "", Math.Round(Rpc, 3), ", Eq. 6.12.2.2.c-7")
                 Else
                     'calculate effective width factors for flange with Table 6.9.4.2.2b-1, Rpc set to 1
                     MyXML.Add_SimpleText("Calculate effective width factors for flange with Table 6.9.4.2.2b-1, Rpc set to 1")
@@ -164,7 +164,7 @@ Partial Module MOD_SteelBeamCalculator
                         c3 = 0
                     Else
                         c1 = 0.2
-                        c2 = 0.138
+                        c2 = 1.38
                         c3 = 0
                     End If
                     MyXML.Add_SimpleEqual("c", "1", Math.Round(c1, 3), " ")
@@ -213,7 +213,7 @@ Partial Module MOD_SteelBeamCalculator
                         h_pw_1 = 2 * S.bf * S.tP
                         h_pw_2 = b_eff * S.tP
                         h_pw_3 = 4 * S.tP * S.tP
-                        h_p = 4 * S.D * S.tP
+                        h_p = S.D * S.tP
                         H = S.bf
                     End If
 
@@ -291,14 +291,14 @@ Partial Module MOD_SteelBeamCalculator
             Limgiven = MyB.Lb * MyB.Kx * MyI.ConvLD
             fyr = AASHTO_9TH_fyr(S, MyXML)
 
-            ' Ao is taken as half the gross area rather than computed from the centreline
+            ' Ao is the area enclosed by the wall centrelines, computed from the centreline
             ' dimensions.
-            Ao = S.A * 0.5
-            MyXML.Add_SimpleEqual("A", "o", "0.5 A =" & Math.Round(Ao, 3), "in2")
+            Ao = (S.bf - S.tP) * (S.D - S.tP)
+            MyXML.Add_SimpleEqual("A", "o", "(bf - tp)(D - tp) =" & Math.Round(Ao, 3), "in2")
             term1 = S.bf - S.tP
             term2 = S.D - S.tP
             ' Sum of b/t around all four walls using centreline widths. For a 10 x 10 x 0.5 box, 2
-            ' x (19 + 19) = 76. With A = 18, J = 4 x 81 / 76 = 4.26.
+            ' x (19 + 19) = 76. With Ao = 90.25, J = 4 x 8145.06 / 76 = 428.69.
             term3 = 2 * (term1 / S.tP + term2 / S.tP)
             J = 4 * Ao ^ 2 / term3
             MyXML.Add_SimpleEqual("J", "", "4 Ao^2/Sum(bm/t) = " & Math.Round(J, 2), "in4, Eq. 6.12.2.2.2e-3")
@@ -350,7 +350,8 @@ Partial Module MOD_SteelBeamCalculator
                 ' This is the same as Cb Rb (val1 - val2 val3) shown in the report, written out in
                 ' full.
                 My_test = MyB.Cb * Rb * (Rpc * m * My - (Rpc * m * My - fyr * a_c) * (Limgiven - Lp) / (Lr - Lp))
-                MyXML.Add_SimpleEqual("M", "n", "Cb Rb (val1 - val2 val3)= " & Math.Round(My_test, 3), " k-in, Eq. 6.12.2.2.2e-2")
+                My_test = Math.Min(My_test, Rb * Myce)
+                MyXML.Add_SimpleEqual("M", "n", "Cb Rb (val1 - val2 val3) <= Rb val1 = " & Math.Round(My_test, 3), " k-in, Eq. 6.12.2.2.2e-2")
 
             End If
 
