@@ -193,7 +193,7 @@ Partial Module MOD_SteelBeamCalculator
                             C3 = 0
                         Else
                             C1 = 0.2
-                            C2 = 0.138
+                            C2 = 1.38
                             C3 = 0
 
                         End If
@@ -229,7 +229,7 @@ Partial Module MOD_SteelBeamCalculator
                             C3 = 0
                         Else
                             C1 = 0.2
-                            C2 = 0.138
+                            C2 = 1.38
                             C3 = 0
 
                         End If
@@ -302,7 +302,7 @@ Partial Module MOD_SteelBeamCalculator
                 If P >= 0 Then
                     MyXML.Add_SimpleText("Section is non-compact for flexure under compression:")
                     'ULTIMATE STRENGTH
-                    EQ = P / MyB.Pa + Mxx / MyB.MaX + Myy / MyB.MaY
+                    EQ = P / MyB.Pa + Math.Abs(Mxx) / MyB.MaX + Math.Abs(Myy) / MyB.MaY
                     'Report
                     MyXML.Add_ThreeFractionsAddSubtract("Stress check", "", "", 0, "P", "u", "", "P", "r", "", "+", 0, "M", "ux", "", "M", "rx", "", "+", 0, "M", "uy", "", "M", "ry", "", Math.Round(EQ, 3), ", Eq. 6.9.2.2.1-1")
                     If EQ <= 1 Then
@@ -322,7 +322,7 @@ Partial Module MOD_SteelBeamCalculator
                 ' compression.
                 pr = Math.Abs(P / MyB.Pa)
                 If pr < 0.2 Then
-                    EQ = Math.Abs(P / (2 * MyB.Pa)) + Mxx / MyB.MaX + Myy / MyB.MaY
+                    EQ = Math.Abs(P / (2 * MyB.Pa)) + Math.Abs(Mxx) / MyB.MaX + Math.Abs(Myy) / MyB.MaY
                     MyXML.Add_ThreeFractionsAddSubtract("Stress check", "", "", 0, "P", "u", "", "2 P", "r", "", "+", "", "M", "ux", "", "M", "rx", "", "+", "", "M", "uy", "", "M", "ry", "", Math.Round(EQ, 3), ", Eq. 6.8.2.2.1-1")
                 Else
                     EQ = Math.Abs(P / MyB.Pa) + 8 / 9 * (Math.Abs(Mxx) / MyB.MaX + Math.Abs(Myy) / MyB.MaY)
