@@ -45,10 +45,10 @@ Partial Module MOD_SteelBeamCalculator
             ' With E = 29000 ksi and Fy = 36 ksi, lim1 = 64.444 and lim2 = 1530.556.
             Dim lim1 = 0.08 * S.E / S.Fy
             MyXML.Add_FractionSimple("lim", "1", "", "0.08 E", "s", "", "", "f", "y", "", "", Math.Round(lim1, 3), " in")
-            ' zHolder is the cap applied after all branches. Only the lim1 branch sets it from the
+            ' zHolder is the cap applied after all branches. It is set from the plastic
             ' section modulus of the bending axis.
-            zHolder = S.Fy * S.Zxx
-            MyXML.Add_TwoParameterMultiply("M", "p", "f", "y", "Z", "xx", Math.Round(zHolder, 5), "k-in")
+            zHolder = S.Fy * If(IsXaxis, S.Zxx, S.Zyy)
+            MyXML.Add_TwoParameterMultiply("M", "p", "f", "y", "Z", If(IsXaxis, "xx", "yy"), Math.Round(zHolder, 5), "k-in")
 
             'lim 1
             If aSlen <= lim1 Then
