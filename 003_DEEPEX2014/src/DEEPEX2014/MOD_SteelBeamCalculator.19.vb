@@ -157,7 +157,7 @@ Partial Module MOD_SteelBeamCalculator
             ' A positive MyWeBT replaces the web ratio computed just above.
             If MyWeBT > 0 Then
                 K = (S.bf - 2 * MyWeBT) / MyWeBT
-                MyCalc.Add_TwoParameterFractionExtended("T/tf = C/t =", "", "Bf -2 t", "", "", "t", "", "", Math.Round(K, 3), " ", Math.Round(S.T, MyI.RoundDX), 1, 1, Math.Round(S.tw, MyI.RoundDX))
+                MyCalc.Add_TwoParameterFractionExtended("T/tf = C/t =", "", "Bf -2 t", "", "", "t", "", "", Math.Round(K, 3), " ", Math.Round(S.bf - 2 * MyWeBT, MyI.RoundDX), 1, 1, Math.Round(MyWeBT, MyI.RoundDX))
 
             Else
 
@@ -221,7 +221,7 @@ Partial Module MOD_SteelBeamCalculator
             ' flanges.
             If MyWebT > 0 Then
                 K = (S.bf - 2 * MyWebT) / MyWebT
-                MyCalc.Add_TwoParameterFractionExtended("T/tf = C/t =", "", "Bf -2 t", "", "", "t", "", "", Math.Round(K, 3), " ", Math.Round(S.T, MyI.RoundDX), 1, 1, Math.Round(S.tw, MyI.RoundDX))
+                MyCalc.Add_TwoParameterFractionExtended("T/tf = C/t =", "", "Bf -2 t", "", "", "t", "", "", Math.Round(K, 3), " ", Math.Round(S.bf - 2 * MyWebT, MyI.RoundDX), 1, 1, Math.Round(MyWebT, MyI.RoundDX))
 
             Else
 
