@@ -393,6 +393,7 @@ Namespace DEEPEX2014
                         FlangeIsCompact = 1
                         str = GREEK_Lamda & " greater than " & GREEK_Lamda & "p, section web is non-compact."
                     End If
+                    MyCalc.Add("<row><c><x v='" & str & "'/></c></row>")
                 End If
                 '--------for hollow rectangular sections-------------------------------'
                 If MyS.Type = 2 Then
@@ -421,6 +422,7 @@ Namespace DEEPEX2014
                         FlangeIsCompact = 2
                         str = GREEK_Lamda & " greater than " & GREEK_Lamda & "np, section web is slender"
                     End If
+                    MyCalc.Add("<row><c><x v='" & str & "'/></c></row>")
                 End If
 
                 ' The integer return duplicates the worse of the two ByRef flags.
