@@ -106,8 +106,8 @@ Partial Module MOD_SteelBeamCalculator
             Dim Max_Elastic_Tension As Double = Math.Min(Math.Min(Math.Min(bottomRight, bottom), Math.Min(TopLeft, Top)), 0.0)
             Dim Class1_MML As Double
             Dim Class2_mml As Double
-            ' Both branches divide by 13·alpha − 1, so the class 1 and 2 limits depend on the
-            ' clamped alpha.
+            ' The first branch divides by 13·alpha − 1 and the second by alpha, so the class 1
+            ' and 2 limits depend on the clamped alpha.
             If (Twref > 0.5) Then
 
                 With MyCalc
@@ -128,15 +128,15 @@ Partial Module MOD_SteelBeamCalculator
                     .Add_SimpleText(GREEK_ALPHA & " 0.5 or smaller thus classification limits:")
                 End With
 
-                Class1_MML = (36 * Eps2) / (13 * Twref - 1)
-                Class2_mml = (41.5 * Eps2) / (13 * Twref - 1)
+                Class1_MML = (36 * Eps2) / Twref
+                Class2_mml = (41.5 * Eps2) / Twref
                 With MyCalc
-                    .Add_FractionOneByTwoExtended("Limit Class 1: LIM", "1", "36 " & GREEK_Epsilon, "", "", "13 " & GREEK_ALPHA, "", "", "-1", "", "", Math.Round(Class1_MML, 3), ", Class 1 webs bending/compression", Math.Round(36 * Eps2, 4), 0.0, 0.0, Math.Round(13 * Twref, 4), 0.0, -1)
+                    .Add_TwoParameterFractionExtended("Limit Class 1: LIM", "1", "36 " & GREEK_Epsilon, "", "", GREEK_ALPHA, "", "", Math.Round(Class1_MML, 3), ", Class 1 webs bending/compression", Math.Round(36 * Eps2, 4), 0.0, 0.0, Math.Round(Twref, 4))
 
                 End With
 
                 With MyCalc
-                    .Add_FractionOneByTwoExtended("Limit Class 2: LIM", "2", "41.5 " & GREEK_Epsilon, "", "", "13 " & GREEK_ALPHA, "", "", "-1", "", "", Math.Round(Class2_mml, 3), ", Class 2 webs bending/compression", Math.Round(41.5 * Eps2, 4), 0.0, 0.0, Math.Round(13 * Twref, 4), 0.0, -1)
+                    .Add_TwoParameterFractionExtended("Limit Class 2: LIM", "2", "41.5 " & GREEK_Epsilon, "", "", GREEK_ALPHA, "", "", Math.Round(Class2_mml, 3), ", Class 2 webs bending/compression", Math.Round(41.5 * Eps2, 4), 0.0, 0.0, Math.Round(Twref, 4))
                 End With
             End If
             ' Psi is the tension stress over FyConverted. With tension −100 and FyConverted 355,
@@ -149,7 +149,7 @@ Partial Module MOD_SteelBeamCalculator
 
             Dim Class3_MML As Double
             'not fy!! but grade of steel ... thing.
-            If Max_Elastic_Compression < FyConverted Or Max_Elastic_Tension < -FyConverted Then
+            If Max_Elastic_Tension > -FyConverted Then
 
                 ' With Eps2 = 1 and psi = −0.282, this gives 42/(0.67 − 0.093) = 72.8.
                 Class3_MML = (42 * Eps2) / (0.67 + 0.33 * Idel)
