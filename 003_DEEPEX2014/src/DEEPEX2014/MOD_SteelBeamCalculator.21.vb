@@ -41,7 +41,7 @@ Partial Module MOD_SteelBeamCalculator
             Dim EC7_HS_Classify_Flange_Class2_ClassLIM_B As Double
             Dim EC7_HS_Classify_Flange_Class3_ClassLIM_B As Double
 
-            MyCalc.Add_TwoParameterFractionExtended("T/tf = C/t =", "", "T", "", "", "t", "f", "", System.Math.Round(CT, 3), " ", Math.Round(S.T, MyI.RoundDX), 1, 1, Math.Round(S.tw, MyI.RoundDX))
+            MyCalc.Add_TwoParameterFractionExtended("T/tf = C/t =", "", "c", "", "", "t", "f", "", System.Math.Round(CT, 3), " ", Math.Round(c, MyI.RoundDX), 1, 1, Math.Round(S.tf, MyI.RoundDX))
 
             ' For unit systems other than 2, the 235 reference is rescaled by the ratio of the
             ' unit factors, and MyFy is converted by ConvFY.
@@ -111,11 +111,11 @@ Partial Module MOD_SteelBeamCalculator
                 MyCalc.Add_SimpleText(GREEK_ALPHA & " 0.5 or smaller thus classification limits:")
 
                 'CLASS 1
-                EC7_HS_Classify_Flange_Class1_ClassLIM_B = (36.0# * Epsilon / (13.0# * alfa - 1))
+                EC7_HS_Classify_Flange_Class1_ClassLIM_B = (36.0# * Epsilon / alfa)
                 'CLASS 2
-                EC7_HS_Classify_Flange_Class2_ClassLIM_B = (41.5 * Epsilon / (13.0# * alfa - 1))
-                MyCalc.Add_FractionOneByTwoExtended("Limit Class 1: LIM", "1", "36 " & Mod_Math.GREEK_Epsilon, "", "", "13 " & Mod_Math.GREEK_ALPHA, "", "", "-1", "", "", Math.Round(EC7_HS_Classify_Flange_Class1_ClassLIM_B, 3), ", Class 1 flange bending/compression", Math.Round(36.0# * Epsilon, 4), 0.0#, 0.0#, Math.Round(13.0# * alfa, 4), 0.0#, -1)
-                MyCalc.Add_FractionOneByTwoExtended("Limit Class 2: LIM", "2", "41.5 " & Mod_Math.GREEK_Epsilon, "", "", "13 " & Mod_Math.GREEK_ALPHA, "", "", "-1", "", "", Math.Round(EC7_HS_Classify_Flange_Class2_ClassLIM_B, 3), ", Class 2 flange bending/compression", Math.Round(41.5 * Epsilon, 4), 0.0#, 0.0#, Math.Round(13.0# * alfa, 4), 0.0#, -1)
+                EC7_HS_Classify_Flange_Class2_ClassLIM_B = (41.5 * Epsilon / alfa)
+                MyCalc.Add_TwoParameterFractionExtended("Limit Class 1: LIM", "1", "36 " & Mod_Math.GREEK_Epsilon, "", "", Mod_Math.GREEK_ALPHA, "", "", Math.Round(EC7_HS_Classify_Flange_Class1_ClassLIM_B, 3), ", Class 1 flange bending/compression", Math.Round(36.0# * Epsilon, 4), 0.0#, 0.0#, Math.Round(alfa, 4))
+                MyCalc.Add_TwoParameterFractionExtended("Limit Class 2: LIM", "2", "41.5 " & Mod_Math.GREEK_Epsilon, "", "", Mod_Math.GREEK_ALPHA, "", "", Math.Round(EC7_HS_Classify_Flange_Class2_ClassLIM_B, 3), ", Class 2 flange bending/compression", Math.Round(41.5 * Epsilon, 4), 0.0#, 0.0#, Math.Round(alfa, 4))
 
             End If
 
@@ -124,12 +124,11 @@ Partial Module MOD_SteelBeamCalculator
             Seff_fac = UnityT_Com_Bot / MyFy
             MyCalc.Add_TwoParameterFractionExtended(GREEK_PSI, "", Mod_Math.GREEK_Sigma, "max.Tension", "", "f", "y", "", System.Math.Round(Seff_fac, 3), " ", Math.Round(UnityT_Com_Bot, 3), 0, 0, Math.Round(MyFy, 3))
             'Class 3
-            If UnityT_Com_Top < MyFy Or UnityT_Com_Bot < -MyFy Then
+            If Seff_fac > -1.0# Then
                 EC7_HS_Classify_Flange_Class3_ClassLIM_B = (42.0# * Epsilon / (0.67 + 0.33 * Seff_fac))
                 MyCalc.Add_TwoParameterFraction("Limit Class 3: LIM", "3", "42 " & GREEK_Epsilon, "", "0.67 + 0.33 " & GREEK_PSI, "", Math.Round(EC7_HS_Classify_Flange_Class3_ClassLIM_B, 3), ", Class 3 bending compression")
             Else
-                ' Here the corner stresses reach MyFy in compression and stay within -MyFy in
-                ' tension. With psi = 0 this limit is 0, so any positive CT is classed 4.
+                ' Here psi is -1 or smaller, so the tension stress reaches MyFy or more.
                 EC7_HS_Classify_Flange_Class3_ClassLIM_B = 62.0# * Epsilon * (1.0# - Seff_fac) * System.Math.Sqrt(System.Math.Abs(Seff_fac))
                 MyCalc.Add_ParameterMultiplyParenthesesTwoParametersTimesLastParameterPower("Limit Class 3: LIM", "3", "62 " & GREEK_Epsilon, "", "1", "", Mod_Math.GREEK_PSI, "", "|" & GREEK_PSI & "|", "", "0.5", Math.Round(EC7_HS_Classify_Flange_Class3_ClassLIM_B, 3), "Class 3 bending compression")
             End If
