@@ -188,7 +188,7 @@ Partial Module MOD_SteelBeamCalculator
         End Function
 
         Public Function EC7_EN1993_1_5_Buckling_Kc_Outstand(ByRef sigmaOut As Double, ByRef sigmaIn As Double, ByRef MyCalc As MyXML_Result, ByVal subnote As String) As Double
-            ' alpha represents sigma_in/sigma_out, and the value of kc represents the correlation factor
+            ' alpha (psi) is the smaller over the larger compressive stress: sigma_in/sigma_out when the tip is more compressed, sigma_out/sigma_in when the root is; kc is the buckling factor
 
             Dim MyAlpha As Double
             ' 23.8 is kept when the larger of the two stresses is not positive, or when psi is
@@ -214,15 +214,14 @@ Partial Module MOD_SteelBeamCalculator
             ' zero, give 0.43.
             If sigmaIn > 0 And sigmaIn > sigmaOut Then
                 ' we should reduce the flange
-                MyAlpha = sigmaIn / sigmaOut
-                MyCalc.Add_TwoParameterFractionExtended(GREEK_PSI, "", GREEK_Sigma, "in." & subnote, "", GREEK_Sigma, "out." & subnote, "", Math.Round(MyAlpha, 3), "", Math.Round(sigmaIn, 3), 0, 0, Math.Round(sigmaOut, 3))
+                MyAlpha = sigmaOut / sigmaIn
+                MyCalc.Add_TwoParameterFractionExtended(GREEK_PSI, "", GREEK_Sigma, "out." & subnote, "", GREEK_Sigma, "in." & subnote, "", Math.Round(MyAlpha, 3), "", Math.Round(sigmaOut, 3), 0, 0, Math.Round(sigmaIn, 3))
                 If MyAlpha >= 0 And MyAlpha <= 1 Then
                     EC7_EN1993_1_5_Buckling_Kc_Outstand = 0.578 / (MyAlpha + 0.34)
                     MyCalc.Add_TwoParameterFraction("K", GREEK_Sigma & "." & subnote, "0.578", "", "0.34 + " & GREEK_PSI, "", Math.Round(EC7_EN1993_1_5_Buckling_Kc_Outstand, 3), " since " & GREEK_PSI & " is between 0 and 1")
-                End If
-                ' A psi of exactly -1, above 1 or infinite (sigmaOut = 0) falls to the final Else
+                ' A psi of exactly -1 falls to the final Else
                 ' and gives 0.43. Example: psi = -0.5 gives 1.7 + 2.5 + 4.275 = 8.475.
-                If MyAlpha < 0 And MyAlpha > -1 Then
+                ElseIf MyAlpha < 0 And MyAlpha > -1 Then
                     EC7_EN1993_1_5_Buckling_Kc_Outstand = 1.7 - 5 * MyAlpha + 17.1 * MyAlpha ^ 2
 
                     MyCalc.Add_ThreeParameterAdd("K", GREEK_Sigma & "." & subnote, "1.7", "", "", "-", "5 " & GREEK_PSI, "", "", "+", "17.1" & GREEK_PSI, "", "2", 1.7, Math.Round(5 * MyAlpha, 3), Math.Round(17.1 * MyAlpha ^ 2, 3), Math.Round(EC7_EN1993_1_5_Buckling_Kc_Outstand, 3), ", must be greater than 23.8.")
