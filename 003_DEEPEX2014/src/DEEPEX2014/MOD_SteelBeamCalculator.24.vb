@@ -69,7 +69,7 @@ Partial Module MOD_SteelBeamCalculator
 
                         ' No strong-axis reduction applies only when Ned is within both Eq. 6.33
                         ' and Eq. 6.34; exceeding either one triggers Eq. 6.36.
-                        If Ned <= LimN1 And Ned <= LimN2 Then
+                        If Math.Abs(Ned) <= LimN1 And Math.Abs(Ned) <= LimN2 Then
                             .Add_SimpleText("Design axial force Ned smaller than Nlimit1 and Nlimit2, no reduction required in strong axis:")
                             MnyRD = MplyRD
                             .Add_TwoParameterMultiply("M", "nyRD", "", "", "M", "plyRD", Math.Round(MnyRD, MyI.RoundF), MyI.UnitM)
@@ -88,10 +88,10 @@ Partial Module MOD_SteelBeamCalculator
                             End If
                         End If
 
-                        Dim LimN3 As Double = S.T * S.tw * S.Fy * MyI.ConvFY
+                        Dim LimN3 As Double = S.T * S.tw * MyFy * MyI.ConvFY
                         .Add_ThreeParameterMultiply("Weak axis Axial N", "LIM3", "T", "", "t", "w", "F", "y", Math.Round(S.T, MyI.RoundDX), Math.Round(S.tw, MyI.RoundDX), Math.Round(MyFy, MyI.RoundF), Math.Round(LimN3, MyI.RoundF), MyI.UnitF)
 
-                        If Ned <= LimN3 Then
+                        If Math.Abs(Ned) <= LimN3 Then
                             MnzRD = MplzRD
                             .Add_SimpleText("Design axial force Ned smaller than Nlimit3 no reduction required in weak axis:")
                             .Add_TwoParameterMultiply("M", "nzRD", "", "", "M", "plzRD", Math.Round(MnzRD, MyI.RoundF), MyI.UnitM)
@@ -131,7 +131,7 @@ Partial Module MOD_SteelBeamCalculator
                             .Add_SimpleEqual(Mod_Math.GREEK_ALPHA, "w", "0.5", "")
                         End If
 
-                        If Ned <= LimN1 And Ned <= LimN2 Then
+                        If Math.Abs(Ned) <= LimN1 And Math.Abs(Ned) <= LimN2 Then
                             .Add_SimpleText("Design axial force Ned smaller than Nlimit1 and Nlimit2, no reduction required in strong axis:")
                             MnyRD = MplyRD
                             .Add_TwoParameterMultiply("M", "nyRD", "", "", "M", "plyRD", Math.Round(MnyRD, MyI.RoundF), MyI.UnitM)
@@ -146,10 +146,10 @@ Partial Module MOD_SteelBeamCalculator
                             End If
                         End If
 
-                        Dim LimN3 As Double = S.T * S.tw * S.Fy * MyI.ConvFY
+                        Dim LimN3 As Double = S.T * S.tw * MyFy * MyI.ConvFY
                         .Add_ThreeParameterMultiply("Weak axis Axial N", "LIM3", "T", "", "t", "w", "F", "y", Math.Round(S.T, MyI.RoundDX), Math.Round(S.tw, MyI.RoundDX), Math.Round(MyFy, MyI.RoundF), Math.Round(LimN3, MyI.RoundF), MyI.UnitF)
 
-                        If Ned <= LimN3 Then
+                        If Math.Abs(Ned) <= LimN3 Then
                             MnzRD = MplzRD
                             .Add_SimpleText("Design axial force Ned smaller than Nlimit3 no reduction required in weak axis:")
                             .Add_TwoParameterMultiply("M", "nzRD", "", "", "M", "plzRD", Math.Round(MnzRD, MyI.RoundF), MyI.UnitM)
