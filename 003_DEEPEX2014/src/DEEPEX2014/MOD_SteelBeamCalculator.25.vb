@@ -46,6 +46,7 @@ Partial Module MOD_SteelBeamCalculator
                     ' Exponent for hollow sections from n. Example: n = 0.5 gives 1.66 / (1 -
                     ' 0.2825) = 2.314. The cap of 6 is reached near n = 0.80.
                     alpha = 1.66 / (1 - 1.13 * (RatN ^ 2))
+                    If alpha < 0 Then alpha = 6.0
                     alpha = Math.Min(alpha, 6.0)
                     alpha1 = alpha
                     MyCalc.Add_SimpleText("HS type sections, from paragraph 6.2.9.1 (6):")
@@ -85,13 +86,13 @@ Partial Module MOD_SteelBeamCalculator
             MyCalc.Add_GenericEquations("Biaxial bending stress check RAT", "bx", RATeq, Math.Round(RAT, 3), " Eq. 6.41")
 
             '------------------------------------------------------------------
-            MXdes = MnyRd * (((1 - ((Math.Abs(MzEd) / MnZRD) ^ alpha1)) ^ (1 / alpha)))
+            MXdes = MnyRd * ((Math.Max(1 - ((Math.Abs(MzEd) / MnZRD) ^ alpha1), 0.0) ^ (1 / alpha)))
             ' Strong-axis capacity from setting Eq. 6.41 equal to 1 with the weak-axis demand
             ' fixed. Example: weak term 0.354, alpha 2 gives MnyRd * 0.646^0.5 = 0.804 MnyRd.
             MXdes = Math.Max(MXdes, 0.0)
             MyCalc.Add_SimpleEqual("Strong axis bending capacity, M", "yCAP", Math.Round(MXdes, MyI.RoundM), MyI.UnitM & " from Eq. 6.41")
             '---------------------------------------------------
-            MYdes = MnZRD * ((1 - ((Math.Abs(MyEd) / MnyRd) ^ alpha)) ^ (1 / alpha1))
+            MYdes = MnZRD * (Math.Max(1 - ((Math.Abs(MyEd) / MnyRd) ^ alpha), 0.0) ^ (1 / alpha1))
             ' Mirror of the strong-axis capacity, with the exponents swapped.
             MYdes = Math.Max(MYdes, 0.0)
             MyCalc.Add_SimpleEqual("Weak axis bending capacity, M", "zCAP", Math.Round(MYdes, MyI.RoundM), MyI.UnitM & " from Eq. 6.41")
