@@ -244,7 +244,9 @@ Err_:
             Dim PHI_Z As Double = EC7_Compression_Buckling_PHIfactor(AlphaZ, LAMDA_Zdash, MyCalc, "zFb")
 
             Xy = EC7_Compression_Bucling_Xfactor(PHI_Y, LAMDA_Ydash, MyCalc, "yFb")
+            Xy = Math.Min(Xy, 1.0)
             Xz = EC7_Compression_Bucling_Xfactor(PHI_Z, LAMDA_Zdash, MyCalc, "zFb")
+            Xz = Math.Min(Xz, 1.0)
             NbRX = Xy * S.A * MyFY * MyI.ConvFY / GammaM1
             NbRY = Xz * S.A * MyFY * MyI.ConvFY / GammaM1
 
