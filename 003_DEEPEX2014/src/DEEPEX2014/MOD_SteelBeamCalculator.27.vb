@@ -84,13 +84,13 @@ Partial Module MOD_SteelBeamCalculator
                             End If
                         Else
                             MyCalc.Add_SimpleText("Examine weak axis buckling curve:")
-                            ' For weak-axis buckling both ratio branches compare tf with Tck30_c.
-                            If S.tf <= Tck30_c Then
+                            ' For weak-axis buckling in this ratio branch tf is compared with Tck40_d.
+                            If S.tf <= Tck40_d Then
                                 EC7_Curve = 3
-                                MyCalc.Add_SimpleEqual("t", "f", Math.Round(S.tf, MyI.RoundDX), MyI.UnitD & " smaller equal to " & Math.Round(Tck30_c, MyI.RoundDX))
+                                MyCalc.Add_SimpleEqual("t", "f", Math.Round(S.tf, MyI.RoundDX), MyI.UnitD & " smaller equal to " & Math.Round(Tck40_d, MyI.RoundDX))
                             Else
                                 EC7_Curve = 4
-                                MyCalc.Add_SimpleEqual("t", "f", Math.Round(S.tf, MyI.RoundDX), MyI.UnitD & " greater than " & Math.Round(Tck30_c, MyI.RoundDX))
+                                MyCalc.Add_SimpleEqual("t", "f", Math.Round(S.tf, MyI.RoundDX), MyI.UnitD & " greater than " & Math.Round(Tck40_d, MyI.RoundDX))
                             End If
                         End If
 
@@ -213,7 +213,7 @@ Partial Module MOD_SteelBeamCalculator
             ' resistance.
             Xlt = Xfactor_LT
             EC7_LateralTorsionalBucklign_MbRd = Xfactor_LT * MomentModulus * MyI.ConvDX * MyFy * MyI.ConvFY / GammaM1
-            MyCalc.Add_FractionTwoByOneExtended("M", "RLT", "W" & subscr & " X", "LT", "", "F", "y", "", GREEK_GAMMA, "M1", "", Math.Round(EC7_LateralTorsionalBucklign_MbRd, MyI.RoundM), MyI.UnitF,
+            MyCalc.Add_FractionTwoByOneExtended("M", "RLT", "W" & subscr & " X", "LT", "", "F", "y", "", GREEK_GAMMA, "M1", "", Math.Round(EC7_LateralTorsionalBucklign_MbRd, MyI.RoundM), MyI.UnitM,
                                                 Math.Round(Xfactor_LT * MomentModulus * MyI.ConvDX, MyI.RoundDX), 1.0, 1.0, Math.Round(MyFy, MyI.RoundF), 1.0, Math.Round(GammaM1, 3))
 
         End Function
