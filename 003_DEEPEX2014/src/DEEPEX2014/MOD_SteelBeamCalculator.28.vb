@@ -159,7 +159,11 @@ Partial Module MOD_SteelBeamCalculator
 
                 ' Example: eY = 4 and alpha_LT = 0.5 give sqrt(4) * 0.5 = 1. With Cmy0 = 0.6, Cmy
                 ' = 0.6 + 0.4 * 1 / 2 = 0.8.
-                Cmy = B.CmX + (1 - B.CmX) * Math.Sqrt(eY) * lt / (1 + Math.Sqrt(eY) * lt)
+                If N = 0 Then
+                    Cmy = If(lt > 0, 1.0#, B.CmX)
+                Else
+                    Cmy = B.CmX + (1 - B.CmX) * Math.Sqrt(eY) * lt / (1 + Math.Sqrt(eY) * lt)
+                End If
                 With MyCalc
                     .Add_SimpleEqual("C", "my", "CmY,0 + (1 - CmY,0) " & GREEK_Epsilon & "Y^0.5 " & GREEK_ALPHA & "LT /(1 + " & GREEK_Epsilon & "Y^0.5 " & GREEK_ALPHA & "LT)= " & Math.Round(Cmy, 3), "Table A.1 cont.")
                 End With
@@ -223,15 +227,15 @@ Partial Module MOD_SteelBeamCalculator
                 .Add_SimpleEqual("C", "yz", " 1 + (wZ - 1)[(2 - 14 Cmz^2 " & GREEK_Lamda & ".MAX^2 /wZ^5) nPL - Clt]= " & Math.Round(cyz, 3), " auxiliary term Table A.1")
             End With
 
-            ' The floor is 0.6 * sqrt(wy/wz) times the elastic-to-plastic ratio about z. Example:
+            ' The floor is 0.6 * sqrt(wz/wy) times the elastic-to-plastic ratio about z. Example:
             ' wy = wz = 1.5 and Syy/Zyy = 0.667 give 0.4.
-            cyzMin = 0.6 * Math.Sqrt(wy / wz) * (S.Syy / S.Zyy)
+            cyzMin = 0.6 * Math.Sqrt(wz / wy) * (S.Syy / S.Zyy)
             cyz = Math.Max(cyz, cyzMin)
             ReDim ULNY(2), SLNY(2), SUNY(2), opy(2)
             ReDim ULDY(1), SLDY(1), SUDY(1), opz(1)
-            ULNY(0) = "0.6 w" : SLNY(0) = "y" : SUNY(0) = "0.5"
+            ULNY(0) = "0.6 w" : SLNY(0) = "z" : SUNY(0) = "0.5"
             ULNY(1) = "W" : SLNY(1) = "el.z"
-            ULDY(0) = "w" : SLDY(0) = "z" : SUDY(0) = "0.5"
+            ULDY(0) = "w" : SLDY(0) = "y" : SUDY(0) = "0.5"
             ULDY(1) = "W" : SLDY(1) = "pl.yz"
             With MyCalc
                 .Add_FractionGeneric("min C", "yz", opy, ULNY, SLNY, SUNY, opz, ULDY, SLDY, SUDY, Math.Round(cyz, 3), " auxiliary term Table A.1")
