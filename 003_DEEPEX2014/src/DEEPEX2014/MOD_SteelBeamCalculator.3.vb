@@ -405,7 +405,7 @@ Partial Module MOD_SteelBeamCalculator
                         MyEQ = "fa/Fa>=0.15 ASD H1-2"
 
                         If fa / (0.6 * MyS.Fy) + fby / MyB.Fby < 1 Then
-                            Mdes_XX = (1 - fa / (0.6 * MyS.Fy) - fby / MyB.Fby) * MyS.Sxx / 12
+                            Mdes_XX = (1 - fa / (0.6 * MyS.Fy) - fby / MyB.Fby) * MyB.Fbx * MyS.Sxx / 12
                         End If
 
 
@@ -435,20 +435,20 @@ Partial Module MOD_SteelBeamCalculator
                     MyStr = "Fey= 12 " & Mod_Math.GREEK_PI & "^2 E/[23 (Ky Ly/ry)^2]= " & Math.Round(Fey, 2) & "ksi"
                     MyCalc.Add("<row><c><x v='" & MyStr & "'/></c></row>")
 
-                    rat = ratP + ratbx + ratby 'AXIAL LESS CRITICAL, EARLIER CHECKS IF A SECTION PASSES IT PASSES FOR ALL AXIAL LOADS
+                    rat = ratP + fbx / MyB.Fbx + fby / MyB.Fby 'AXIAL LESS CRITICAL, EARLIER CHECKS IF A SECTION PASSES IT PASSES FOR ALL AXIAL LOADS
 
                     MyEQ = "fa/Fa<=0.15 ASD H1-3"
                     MyStr = "RAT.H1-3= fa/Fa + fbx/Fbx + fby/Fby = " & Math.Round(rat, 3)
                     MyCalc.Add("<row><c><x v='" & MyStr & "'/></c></row>")
 
-                    If ratP + ratby < 1 Then
-                        Mdes_XX = (1 - ratP - ratby) * ((1 - fa / Fex) * MyB.Fbx) * MyS.Sxx / MyB.CmX / 12
+                    If ratP + fby / MyB.Fby < 1 Then
+                        Mdes_XX = (1 - ratP - fby / MyB.Fby) * MyB.Fbx * MyS.Sxx / 12
                     End If
 
 
                 Else
                     'fa/Fa exceeds maximum allow. ratio...
-                    rat = ratP + fbx / MyB.Fbx + fby / MyB.Fbx
+                    rat = ratP + fbx / MyB.Fbx + fby / MyB.Fby
                     MyEQ = "WARNING: AXIAL FORCE EXCEEDS MAX. ALLOWABLE"
                     MyStr = MyEQ & Math.Round(rat, 3)
                     MyCalc.Add("<row><c><x v='" & MyStr & "'/></c></row>")
@@ -466,7 +466,7 @@ Partial Module MOD_SteelBeamCalculator
             ' allowable when P < 0.
             If fa < 0 Then
 
-                rat = Math.Abs(fa) / MyB.Fa + fbx / MyB.Fbx + fby / MyB.Fbx 'TENSION CASE
+                rat = Math.Abs(fa) / MyB.Fa + fbx / MyB.Fbx + fby / MyB.Fby 'TENSION CASE
                 MyEQ = "TENSION ASD H2-2"
 
             End If
@@ -602,7 +602,7 @@ Partial Module MOD_SteelBeamCalculator
             Else
                 MyB.Fa = Fu_Tens_LRFD_2(MyS)
                 MyB.Pa = MyB.Fa * MyS.A
-                MyString &= ("All. Tension Cap f Pn= " & Math.Round(MyB.Pa, 2) & " k")
+                MyString &= ("All. Tension Cap f Pn= " & Math.Round(MyB.Pa, 2) & " k" & vbNewLine)
             End If
 
             'BENDING X-AXIS ALLOWABLE
