@@ -107,6 +107,7 @@ Partial Module MOD_SteelBeamCalculator
                     MyCalc.Add_GenericEquations("K", "zy", EQN, Math.Round(kzy, 3), " Table B.2")
                     Numerator(0) = "0.05"
                     Power(0) = ""
+                    EQN(0) = MyCalc.Return_FractionGeneric("1 -", "", Value, Numerator, Power, Units, DValue, DEN, Dpower, DUnits)
                     ' This is the same expression with LamdaZ taken as 1. Max keeps the larger of
                     ' the two as kzy.
                     Dim kzy_min As Double = 1 - 0.05 * Ned / ((cmLT - 0.25) * Xz * NrK / GammaM1)
@@ -150,11 +151,11 @@ Partial Module MOD_SteelBeamCalculator
                     ' LamdaZ = 1.2 gives 1.8, which is capped at 1.4. All other types use the same
                     ' form as kyy, with its 0.8 cap.
                     If S.Type = 0 Or S.Type = 3 Then
-                        kzz = cmy * (1 + Min(2 * LamdaZ - 0.6, 1.4) * Ned / (Xz * NrK / GammaM1))
+                        kzz = cmz * (1 + Min(2 * LamdaZ - 0.6, 1.4) * Ned / (Xz * NrK / GammaM1))
                         ReDim Numerator(3), Power(3), Units(3), Value(3)
                         ReDim DEN(2), Dpower(2), DUnits(2), DValue(2)
                         Numerator(0) = "C"
-                        Power(0) = "my"
+                        Power(0) = "mz"
                         Numerator(1) = "(1+ min(2 " & GREEK_Lamda
                         Power(1) = "z"
                         Numerator(2) = "- 0.6, 1.4)"
@@ -245,6 +246,7 @@ Partial Module MOD_SteelBeamCalculator
                         MyCalc.Add_GenericEquations("K", "zy", EQN, Math.Round(kzy, 3), " Table B.2")
                         Numerator(0) = "0.1"
                         Power(0) = ""
+                        EQN(0) = MyCalc.Return_FractionGeneric("1 -", "", Value, Numerator, Power, Units, DValue, DEN, Dpower, DUnits)
                         Dim kzy_min As Double = 1 - 0.1 * Ned / ((cmLT - 0.25) * Xz * NrK / GammaM1)
                         MyCalc.Add_GenericEquations("min K", "zy", EQN, Math.Round(kzy_min, 3), " Table B.2")
                         kzy = Max(kzy, kzy_min)
@@ -388,7 +390,7 @@ Partial Module MOD_SteelBeamCalculator
                 ' the reverse of the compression branch.
                 MyB.Fa = AS4100_NS_Tension(MyS, MyI)
                 MyB.Pa = MyB.Fa * MyS.A
-                TEXT_OUTPUT &= "All. Tension Cap f Pn= " & Math.Round(MyB.Pa, 2) & MyI.UnitF
+                TEXT_OUTPUT &= "All. Tension Cap f Pn= " & Math.Round(MyB.Pa, 2) & MyI.UnitF & vbCrLf
                 MyCalc.Add_SimpleText("Ult. Tension Cap. f Pn= " & Math.Round(MyB.Pa, 2) & MyI.UnitF)
 
             End If
@@ -418,14 +420,14 @@ Partial Module MOD_SteelBeamCalculator
             MyB.MaY = MaY
             TEXT_OUTPUT &= "Ult. Bending Cap. Mny= " & Math.Round(MaY, 2) & MyI.UnitM & vbCrLf
             MyCalc.Add_SimpleText("Ult. Bending Cap. Mny= " & Math.Round(MyB.MaY, 2) & MyI.UnitM)
-            ' This second adjustment multiplies MyB.MaX again, on top of the factor applied above.
+            ' This second adjustment applies the weak-axis factor to MyB.MaY.
             Select Case MyS.Type
                 Case 2, 3 'main axis alpha_s for C Sections
                     MyCalc.Add_SimpleText("Adjustment factor for weak axis bending Channel, HS sections:")
-                    ALPHA_s = AS4100_alpha_s(MyS, MyB, MyI, MyB.MaX, MyCalc, MyB.Ky * MyB.Ly)
+                    ALPHA_s = AS4100_alpha_s(MyS, MyB, MyI, MyB.MaY, MyCalc, MyB.Ky * MyB.Ly)
                     MyCalc.Add_SimpleEqual(GREEK_ALPHA, "sy", Math.Round(ALPHA_s, 3), " Eq. 5.6.1.1 (2)")
-                    MyB.MaX *= ALPHA_s
-                    MyCalc.Add_TwoParameterMultiply("M", "ny", GREEK_ALPHA, "sy", "M", "ny", Math.Round(MyB.MaX, 2) & MyI.UnitM, " adjusted moment capacity")
+                    MyB.MaY *= ALPHA_s
+                    MyCalc.Add_TwoParameterMultiply("M", "ny", GREEK_ALPHA, "sy", "M", "ny", Math.Round(MyB.MaY, 2) & MyI.UnitM, " adjusted moment capacity")
             End Select
 
             ' check stress ratio:
