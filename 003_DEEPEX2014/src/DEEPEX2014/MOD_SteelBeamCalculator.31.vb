@@ -143,16 +143,16 @@ Partial Module MOD_SteelBeamCalculator
                             If FyMPA >= 700 Then
                                 Return -0.5
                             Else
-                                ' In this branch S.bf is compared with the thickness limit, while
-                                ' the kf below 1 branch compares S.tf.
-                                If S.bf > Thick Then
+                                ' In this branch S.tf is compared with the thickness limit, as
+                                ' in the kf below 1 branch.
+                                If S.tf > Thick Then
                                     Return 1
                                 Else
                                     Return 0.5
                                 End If
                             End If
                         Else
-                            If S.bf > Thick Then
+                            If S.tf > Thick Then
                                 Return 1.0
                             Else
                                 Return 0.0
@@ -234,10 +234,10 @@ Partial Module MOD_SteelBeamCalculator
             Dim Moa As Double
             Dim alpha_s As Double
 
-            ' G is taken as E/3.12, so E 200000 gives 64103. The report line shows G before the
+            ' G is taken as E/2.6, so E 200000 gives 76923. The report line shows G before the
             ' ConvFY scaling that follows it.
-            G = s.E / 3.12
-            MyXML.Add_FractionSimple("G", "", "", "E", "", "", "", "2(1 + 2 v)", "", "", "", Math.Round(G, MyI.RoundF), MyI.UnitFy)
+            G = s.E / 2.6
+            MyXML.Add_FractionSimple("G", "", "", "E", "", "", "", "2(1 + v)", "", "", "", Math.Round(G, MyI.RoundF), MyI.UnitFy)
 
             G = G * MyI.ConvFY
 
