@@ -165,15 +165,15 @@ Partial Module MOD_SteelBeamCalculator
             ' For Fy = 355 at MyU = 2 the combined limit is 40 x 0.880 = 35.21.
             __Lim = 40.0# * ChannelFactor
             MyCalc.Add_TwoParameterMultiply("Channel class 3 combined limit, LIM", "3", "40", "", GREEK_Epsilon, "", Round(__Lim, 3), ", Table 11")
-            FlangeQuotient = S.T / S.tw
+            FlangeQuotient = S.bf / S.tf
             MyCalc.Add_TwoParameterFractionExtended("b/t", "", "B", "f", "", "t", "f", "", Round(FlangeQuotient, 3), " ", Round(S.bf, MyI.RoundDX), 1.0#, 1.0#, Round(S.tf, MyI.RoundDX))
             WebQuotient = S.T / S.tw
             MyCalc.Add_TwoParameterFractionExtended("d/t = T/tw", "", "T", "", "", "t", "w", "", Round(WebQuotient, 3), " ", Round(S.T, MyI.RoundDX), 1.0#, 1.0#, Round(S.tw, MyI.RoundDX))
             ChannelQuotient = (S.T + S.bf) / S.tw
             MyCalc.Add_TwoParameterFractionExtended("(b+T)/tw", "", "T", "", "", "t", "w", "", Round(ChannelQuotient, 3), " ", Round(S.T, MyI.RoundDX), 1.0#, 1.0#, Round(S.tw, MyI.RoundDX))
-            ' Only Class 3 or 4 can result, and only FlangeQuotient decides which. WebQuotient and
+            ' Only Class 3 or 4 can result, and only WebQuotient decides which. FlangeQuotient and
             ' ChannelQuotient are written to the report but never compared.
-            If (FlangeQuotient > __Lim) Then
+            If (WebQuotient > __Lim) Then
                 ChannelClass = 4
                 MyCalc.Add_SimpleText("T/tw greater than Web class 3 limit. Web classified as Class 4")
             Else
