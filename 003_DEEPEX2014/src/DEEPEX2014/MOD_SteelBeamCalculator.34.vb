@@ -64,7 +64,7 @@ Partial Module MOD_SteelBeamCalculator
             MyCalc.Add_TwoParameterMultiply("Flange class 2 limit " & GREEK_BETA, "2f", "32", "", GREEK_Epsilon, "", Math.Round(Beta2f, 3), ", Table 11")
             MyCalc.Add_TwoParameterMultiply("Flange class 3 limit " & GREEK_BETA, "3f", "40", "", GREEK_Epsilon, "", Math.Round(Beta3f, 3), ", Table 11")
             BT = S.bf / S.tf
-            MyCalc.Add_TwoParameterFractionExtended("b/T = bf/tf", "", "b", "f", "", "t", "w", "", Math.Round(BT, 3), " ", Math.Round(S.T, MyI.RoundDX), 1, 1, Math.Round(S.tw, MyI.RoundDX))
+            MyCalc.Add_TwoParameterFractionExtended("b/T = bf/tf", "", "b", "f", "", "t", "f", "", Math.Round(BT, 3), " ", Math.Round(S.bf, MyI.RoundDX), 1, 1, Math.Round(S.tf, MyI.RoundDX))
 
 
             ' BT is assigned above, so it must stay ahead of this line.
@@ -191,15 +191,15 @@ Partial Module MOD_SteelBeamCalculator
 
             If MySectionClass <= 2 Then
                 'plastic or compact sections
-                f = S.Zyy * MyFy * ConvF
+                f = S.Zyy * MyFy * ConvF / GammaM0
 
                 MyCalc.Add_FractionTwoByOneExtended("M", subscr & ".y" & subcr2, "W", "pl.y", "", "p", "b", "", GREEK_GAMMA, "M0", "", Math.Round(f, MyI.RoundM), MyI.UnitM & " Eq. 6.13", Math.Round(S.Zyy, MyI.RoundSX), 1, 1, Math.Round(MyFy, MyI.RoundF), 1, Math.Round(GammaM0, 3))
             Else
                 If MySectionClass = 3 Then
                     'semi compact, use the effective modulus
-                    f = ZyEFF * MyFy * ConvF
+                    f = ZyEFF * MyFy * ConvF / GammaM0
 
-                    MyCalc.Add_FractionTwoByOneExtended("M", subscr & ".y" & subcr2, "W", "el.y.eff", "", "p", "b", "", GREEK_GAMMA, "M0", "", Math.Round(f, MyI.RoundM), MyI.UnitM & " Eq. 6.13", Math.Round(S.Syy, MyI.RoundSX), 1, 1, Math.Round(MyFy, MyI.RoundF), 1, Math.Round(GammaM0, 3))
+                    MyCalc.Add_FractionTwoByOneExtended("M", subscr & ".y" & subcr2, "W", "el.y.eff", "", "p", "b", "", GREEK_GAMMA, "M0", "", Math.Round(f, MyI.RoundM), MyI.UnitM & " Eq. 6.13", Math.Round(ZyEFF, MyI.RoundSX), 1, 1, Math.Round(MyFy, MyI.RoundF), 1, Math.Round(GammaM0, 3))
                 Else
                     'slender
                     f = 0
@@ -269,7 +269,7 @@ Partial Module MOD_SteelBeamCalculator
 
                 Case SteelSectionType.P
 
-                    f = 0.6 * S.A / Math.PI
+                    f = 0.6 * S.A
                     MyCalc.Add_TwoParameterMultiply("Pipe section shear area A", "vy", "0.6", "", "A", "st", Math.Round(f, MyI.RoundA), "")
 
             End Select
