@@ -68,7 +68,7 @@ Partial Module MOD_SteelBeamCalculator
 
 
                 ' Both limits must hold for the strong axis to keep its full plastic moment.
-                If Ned <= Limit_1 And Ned <= Limit_2 Then
+                If Math.Abs(Ned) <= Limit_1 And Math.Abs(Ned) <= Limit_2 Then
                     MyCalc.Add_SimpleText("Design axial force Ned smaller than Nlimit1 and Nlimit2, no reduction required in strong axis:")
                     MnyRD = MplyRD
                     MyCalc.Add_TwoParameterMultiply("M", "nyRD", "", "", "M", "plyRD", Math.Round(MnyRD, MyI.RoundF), MyI.UnitM)
@@ -85,10 +85,10 @@ Partial Module MOD_SteelBeamCalculator
                     End If
                 End If
 
-                Limit_3 = S.T * S.tw * S.Fy * MyI.ConvFY
+                Limit_3 = S.T * S.tw * MyFy * MyI.ConvFY
                 MyCalc.Add_ThreeParameterMultiply("Weak axis Axial N", "LIM3", "T", "", "t", "w", "F", "y", Math.Round(S.T, MyI.RoundDX), Math.Round(S.tw, MyI.RoundDX), Math.Round(MyFy, MyI.RoundF), Math.Round(Limit_3, MyI.RoundF), MyI.UnitF)
 
-                If Ned <= Limit_3 Then
+                If Math.Abs(Ned) <= Limit_3 Then
                     MnzRD = MplzRD
                     MyCalc.Add_SimpleText("Design axial force Ned smaller than Nlimit3 no reduction required in weak axis:")
                     MyCalc.Add_TwoParameterMultiply("M", "nzRD", "", "", "M", "plzRD", Math.Round(MnzRD, MyI.RoundF), MyI.UnitM)
@@ -280,7 +280,7 @@ Partial Module MOD_SteelBeamCalculator
 
             'Get capacities: resistances are equal to capacities
             'This reduces biaxial capacity and it is the one that need to be derated for axial loading
-            MXdes = Mrx * (1 - (Math.Abs(MzEd) / Mry) ^ alphaY) ^ (1 / alphaX)
+            MXdes = Mrx * Math.Max(1 - (Math.Abs(MzEd) / Mry) ^ alphaY, 0) ^ (1 / alphaX)
             ' In the same example, MXdes = 100 × (1 - 0.4)^(1/2) ≈ 77.5.
             MXdes = Math.Max(MXdes, 0)
 
@@ -288,7 +288,7 @@ Partial Module MOD_SteelBeamCalculator
             MyCalc.Add_SimpleEqual("Strong axis bending capacity, M", "xCAP", Math.Round(MXdes, MyI.RoundM), MyI.UnitM & " exact method 4.8.2.3")
 
             ' This mirrors MXdes with the roles of the axes swapped.
-            MYdes = Mry * (1 - (Math.Abs(MyEd) / Mrx) ^ alphaX) ^ (1 / alphaY)
+            MYdes = Mry * Math.Max(1 - (Math.Abs(MyEd) / Mrx) ^ alphaX, 0) ^ (1 / alphaY)
             MYdes = Math.Max(MYdes, 0)
             MyCalc.Add_SimpleEqual("Weak axis bending capacity, M", "yCAP", Math.Round(MYdes, MyI.RoundM), MyI.UnitM & " exact method 4.8.2.3")
 
