@@ -52,7 +52,7 @@ Partial Module MOD_SteelBeamCalculator
                                     MyCalc.Add_SimpleText("Based on name section is classified as H")
                                     MyBuckelSel += 1
                                 End If
-                                MyCalc.Add_SimpleEqual("t", "f", Round(S.tf, MyI.RoundDX), MyI.UnitD & " smaller equal to " & Round(MyT, MyI.RoundDX))
+                                MyCalc.Add_SimpleEqual("t", "f", Round(S.tf, MyI.RoundDX), MyI.UnitD & " smaller equal to " & Round(MyB, MyI.RoundDX))
                             Else
                                 MyBuckelSel = 2
                                 'Add based on h/a naming of beam
@@ -60,7 +60,7 @@ Partial Module MOD_SteelBeamCalculator
                                     MyCalc.Add_SimpleText("Based on name section is classified as H")
                                     MyBuckelSel += 1
                                 End If
-                                MyCalc.Add_SimpleEqual("t", "f", Round(S.tf, MyI.RoundDX), MyI.UnitD & " greater than " & Round(MyT, MyI.RoundDX))
+                                MyCalc.Add_SimpleEqual("t", "f", Round(S.tf, MyI.RoundDX), MyI.UnitD & " greater than " & Round(MyB, MyI.RoundDX))
                             End If
                         Else
                             'welded sections
@@ -68,10 +68,10 @@ Partial Module MOD_SteelBeamCalculator
                             'strong axis
                             If S.tf <= MyB Then
                                 MyBuckelSel = 2
-                                MyCalc.Add_SimpleEqual("t", "f", Round(S.tf, MyI.RoundDX), MyI.UnitD & " smaller equal to " & Round(MyT, MyI.RoundDX))
+                                MyCalc.Add_SimpleEqual("t", "f", Round(S.tf, MyI.RoundDX), MyI.UnitD & " smaller equal to " & Round(MyB, MyI.RoundDX))
                             Else
                                 MyBuckelSel = 3
-                                MyCalc.Add_SimpleEqual("t", "f", Round(S.tf, MyI.RoundDX), MyI.UnitD & " greater than " & Round(MyT, MyI.RoundDX))
+                                MyCalc.Add_SimpleEqual("t", "f", Round(S.tf, MyI.RoundDX), MyI.UnitD & " greater than " & Round(MyB, MyI.RoundDX))
                             End If
                         End If
                     Else
@@ -329,13 +329,13 @@ Partial Module MOD_SteelBeamCalculator
                 StartItem = 0
                 EndItem = 0
                 Fy_START = BS5950_Return_Fy_from_Lamda(MyArrFy(StartItem), Lamda)
-                MyBucklingFy_MPA = Fy * Fy_START / MyFy_MPA
+                MyBucklingFy_MPA = MyFy_MPA * Fy_START / MyFy_MPA
             Else
                 If MyFy_MPA >= MyArrFy(Uy) Then
                     StartItem = Uy
                     EndItem = Uy
                     Fy_START = BS5950_Return_Fy_from_Lamda(MyArrFy(StartItem), Lamda)
-                    MyBucklingFy_MPA = Fy * Fy_START / MyFy_MPA
+                    MyBucklingFy_MPA = MyFy_MPA * Fy_START / MyFy_MPA
                 Else
                     ' fy lies strictly inside the range here. The start index must therefore be
                     ' that of the grade just below fy, which keeps StartItem + 1 in bounds.
