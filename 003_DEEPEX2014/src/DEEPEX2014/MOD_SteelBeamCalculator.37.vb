@@ -63,7 +63,7 @@ Partial Module MOD_SteelBeamCalculator
                 MyXML.MyRow.Add("<row><c><x v='Compact or noncompact section, limit for flexural buckling kL/r= 4.71'/></c>" &
                                                 "<f v='1'><n><x v='E'/><s v='steel'/></n>" &
                                                      "<d><x v='F'/><s v='y'/></d></f>" &
-                                                "<c><x v=' = " & Math.Round(RLcy, 2) & "'/></c></row>")
+                                                "<c><x v=' = " & Math.Round(4.71 * (MyS.E / MyS.Fy) ^ 0.5, 2) & "'/></c></row>")
                 ' Arguments go in as RLcz, RLcy, RLcx against parameters RLcx, RLcy, RLcz, so
                 ' inside the callee RLcx is Kx Lx/rX and RLcz is Kx Lb/rX.
                 ResTemp = AISC_360_16_Fcr_E3_E4(kLr_Orig, MyS, MyB, MyEQ, MyXML.MyRow, RLcz, RLcy, RLcx, "16")
@@ -159,7 +159,7 @@ Partial Module MOD_SteelBeamCalculator
                         End If
                         MyXML.Add_SimpleEqual(GREEK_ALPHA, "f", Math.Round(alphaf, 2), "")
                         MyXML.Add_SimpleEqual(GREEK_ALPHA, "w", Math.Round(alphaw, 2), "")
-                        Dim deff As Double = AISC_360_EQ_E7_3(MyS.D - alphaf * tf, LamdaWeb, LamdaRFalnge, LimitFlange1, LimitFlange2, ResTemp, MyS.Fy, MyXML, "D")
+                        Dim deff As Double = AISC_360_EQ_E7_3(MyS.D - alphaf * tf, LamdaWeb, LamdaRWeb, LimitFlange1, LimitFlange2, ResTemp, MyS.Fy, MyXML, "D")
                         ' Example: alphaw = 1, deff = 10, tw = 0.3, alphaf = 2, beff = 6 and tf =
                         ' 0.5 give Aeff = 3 + 6 = 9 in2.
                         Dim Aeff As Double = alphaw * deff * tw + alphaf * beff * tf
@@ -245,8 +245,8 @@ Partial Module MOD_SteelBeamCalculator
                         Dim Hflex As Double = 1
                         ' Hflex is fixed at 1. If the root argument goes negative, Sqrt returns
                         ' NaN, and that carries into Fcr2T.
-                        Fe2 = (FeyMinor + FezMinor) / Hflex * (1 - Sqrt(1 - 4 * FeyMinor * FezMinor * Hflex / (FexMinor + FezMinor) ^ 2))
-                        s = "Fe2= (Fey + Fez) / Hflex * (1 - Sqrt(1 - 4 * Fey * Fez * Hflex / (Fex + Fez) ^ 2))" & Math.Round(Fe2, 2) & " ksi, Eq. E4-3"
+                        Fe2 = (FexMinor + FezMinor) / (2 * Hflex) * (1 - Sqrt(1 - 4 * FexMinor * FezMinor * Hflex / (FexMinor + FezMinor) ^ 2))
+                        s = "Fe2= (Fex + Fez) / (2 Hflex) * (1 - Sqrt(1 - 4 * Fex * Fez * Hflex / (Fex + Fez) ^ 2))" & Math.Round(Fe2, 2) & " ksi, Eq. E4-3"
                         MyCalc.Add("<row><c><x v='" & s & "'/></c></row>")
 
                 End Select
@@ -346,7 +346,7 @@ Partial Module MOD_SteelBeamCalculator
                     LamdaRWeb = LamdaRFlange
                 Case Beam_Type.I_Shape_Built_Up
                     LamdaFlange = MyS.bf / MyS.tf
-                    LamdaWeb = MyS.D / MyS.tf
+                    LamdaWeb = MyS.D / MyS.tw
                     LamdaRFlange = 0.45 * (MyS.E / MyS.Fy) ^ 0.5
                     LamdaRWeb = LamdaRFlange
             End Select
