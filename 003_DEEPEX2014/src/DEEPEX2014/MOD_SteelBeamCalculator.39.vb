@@ -179,9 +179,9 @@ Namespace DEEPEX2014
 
                 '_________________ F.7 DOUBLE ANGLE AND HSS X-X ___________________________
                 If MyS.Type = 2 Then
-                    ' For Type 2 the starting capacity is Fy·Zxx, stored as Mp. The flange and web
+                    ' For Type 2 the starting capacity is Fy·Zyy, stored as Mp. The flange and web
                     ' checks below then compare against it.
-                    MuY_AISC_360_16 = MyS.Fy * MyS.Zxx
+                    MuY_AISC_360_16 = MyS.Fy * MyS.Zyy
                     Mp = MuY_AISC_360_16
                     MyEQ = "AISC 360-16: EQ. F7-1"
                     Dim K As Integer      'K is the case 0-1-2
@@ -245,7 +245,7 @@ Namespace DEEPEX2014
                             BE = Math.Min(BE, hc)
 
                             'PROPERTIES I EFFECTIVE AND Bf Effective calculation 
-                            PROP_IEff = 2 * (((BE * MyS.tw ^ 3) / 12) + BE * MyS.tw * (MyS.D * 0.5 - 0.5 * MyS.tw) ^ 2)
+                            PROP_IEff = 2 * ((((hc - BE) * MyS.tw ^ 3) / 12) + (hc - BE) * MyS.tw * (MyS.D * 0.5 - 0.5 * MyS.tw) ^ 2)
                             ' The section modulus here is the reduced moment of inertia (Iyy minus
                             ' the lost effective-width part) divided by half of D.
                             PROP_Seffe = (MyS.Iyy - PROP_IEff) / (0.5 * MyS.D) ' Ieff/c
