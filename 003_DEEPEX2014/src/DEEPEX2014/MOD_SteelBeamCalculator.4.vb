@@ -88,6 +88,9 @@ Partial Module MOD_SteelBeamCalculator
                 If bftf <= Wratio2 Then
                     WebIsCompact = 0
                     FlangeIsCompact = 0
+                Else
+                    WebIsCompact = 2
+                    FlangeIsCompact = 2
                 End If
             End If
             ' The function returns the most severe of the codes, so a slender result in any one
@@ -258,7 +261,7 @@ Partial Module MOD_SteelBeamCalculator
                     If MyS.WebIsCompact > 0 Or MyS.FlangeIsCompactB > 0 Then
                         Mm = MyS.Sxx * (MyS.Fy - fy_c) / 12  'Convert to ft
                         bftf = MyS.bf / (2 * MyS.tf)
-                        Fratio1 = 65 / MyS.Fy 'Compact section
+                        Fratio1 = 65 / MyS.Fy ^ 0.5 'Compact section
                         Fratio2 = 141 / (MyS.Fy - 10) ^ 0.5 'Bending section from Beam data book page B-94
                         ' A flange beyond the noncompact limit skips the interpolation and uses
                         ' the ASD-derived slender capacity at Check_Rt_B414_5.
@@ -285,13 +288,18 @@ Partial Module MOD_SteelBeamCalculator
                                 MyEQ = "LRFD 2nd: Local web buckling, Non-compact Lb<=Lp', Cb=1.0"
                             End If
                         ElseIf MyB.Lb > Lp1 And MyB.Lb <= Lr Then
-                            Mcx_flng = Mp - (Mp - Mm) * (Wratio1 - Wratio2) / (Wratio3 - Wratio2)
+                            Mcx_flng = Mp - (Mp - Mm) * (bftf - Fratio1) / (Fratio2 - Fratio1)
                             Mcx_web = Mp - (Mp - Mm) * (Wratio1 - Wratio2) / (Wratio3 - Wratio2)
                             Mn1 = Mp - (Mp - Mm) * (MyB.Lb - Lp) / (Lr - Lp)
-                            Mn1 = Min(Mcx_flng, Mcx_web)
+                            Mn1 = Min(Mn1, Mcx_web)
                             Mn1 = Min(Mcx_flng, Mn1)
                             Mux_LRFD_2 = Min(Mn1, Mp)
                             MyEQ = "LRFD 2nd: Lr< Lb <=Lp', Cb=1.0"
+                        Else
+                            Fcr1 = PI / (MyB.Lb * 12) * (((MyS.E * MyS.Iyy * JJ * MyS.J) + MyS.Iyy * MyS.Cw * (PI * MyS.E / (MyB.Lb * 12)) ^ 2) ^ 0.5) 'Ksi
+                            Fcr1 = Fcr1 / 12 'Convert to ft
+                            Mux_LRFD_2 = Min(Min(Fcr1, Mm), Min(Mcx_flng, Mcx_web))
+                            MyEQ = "LRFD 2nd: Non-compact Lb > Lr= " & Round(Lr, 2) & " ft, Cb=1.0"
                         End If
                     End If
                     If MyB.Cb > 1 Then
@@ -308,11 +316,13 @@ Partial Module MOD_SteelBeamCalculator
                         fb_Lr = Lp + (MyB.Cb * Mp - Mp) * (Lr - Lp) / (MyB.Cb * (Mp - Mm))
                         'F2-6
                         c = (MyS.E * MyS.Iyy * JJ * MyS.J / 2) ^ 0.5
+                        Jtors = MyS.J
                         RootTerm = (1 + (1 + 4 * MyS.Cw * Mp * Mp / (MyS.Iyy * MyB.Cb * MyB.Cb * JJ * JJ * Jtors * Jtors)) ^ 0.5) ^ 0.5
                         fb_Lm = MyB.Cb * PI / Mp * c * RootTerm
                         Lm = Min(fb_Lr, fb_Lm)
+                        Dim CbIn As Double = MyB.Cb
                         If MyB.Lb = Lm Then
-                            MyB.Cb = MyS.Fy * MyS.Zxx / ((MyS.Fy - 10) * MyS.Sxx) / 12
+                            MyB.Cb = MyS.Fy * MyS.Zxx / ((MyS.Fy - 10) * MyS.Sxx)
                         End If
                         'Compact section
                         If MyS.FlangeIsCompactB = 0 And MyS.WebIsCompact = 0 Then 'Section OK (Is a compact section)
@@ -328,7 +338,7 @@ Partial Module MOD_SteelBeamCalculator
                         End If
                         'Non compact Beam
                         If MyS.FlangeIsCompactB = 1 Or MyS.WebIsCompact = 1 Then
-                            Fcr = PI / MyB.Lb * (MyS.E * MyS.Iyy * JJ * MyS.J + MyS.Iyy * MyS.Cw * (PI * MyS.E / (MyB.Lb * 12)) ^ 2) ^ 0.5 'Ksi
+                            Fcr = PI / (MyB.Lb * 12) * (MyS.E * MyS.Iyy * JJ * MyS.J + MyS.Iyy * MyS.Cw * (PI * MyS.E / (MyB.Lb * 12)) ^ 2) ^ 0.5 / 12 'Ksi
                             Fcr = Min(Fcr, Mm)
                             Lm1 = Lp1 + (MyB.Cb * Fcr - Fcr) * (Lr - Lp) / (MyB.Cb * (Mp - Mm))
                             'Case if unbraced length is less than Lm1(shorter than Lm1)
@@ -340,6 +350,7 @@ Partial Module MOD_SteelBeamCalculator
                                 MyEQ = "LRFD 2nd: Mn = f*Mn(Cb=1.0)<=f*Mn' NonCompact Section, Cb>1, Lb> Lm=' " & Round(Lm, 2) & " ft"
                             End If
                         End If
+                        MyB.Cb = CbIn
                     End If
                 End If
             End If
@@ -432,7 +443,7 @@ Check_Rt_B414_1:
                     Mm = MyS.Syy * (MyS.Fy - fy_c) / 12  'Convert to ft
                     Dim bftf As Double
                     bftf = MyS.bf / (2 * MyS.tf)
-                    Fratio1 = 65 / MyS.Fy 'Compact section
+                    Fratio1 = 65 / MyS.Fy ^ 0.5 'Compact section
                     Fratio2 = 141 / (MyS.Fy - 10) ^ 0.5 'Bending section from Beam data book page B-94
                     'Find Mn2 = fb*FbY1 (Equation A1-90
                     Mcy_flng = Mp - (Mp - Mm) * (bftf - Fratio1) / (Fratio2 - Fratio1)
@@ -455,13 +466,16 @@ Check_Rt_B414_1:
                         End If
                     ElseIf MyB.Lb > Lp1 And MyB.Lb <= Lr Then
                         'Internediately lateals supported members (Lp'< Lb <= Lr)
-                        Mcy_flng = Mp - (Mp - Mm) * (Wratio1 - Wratio2) / (Fratio3 - Wratio2)
+                        Mcy_flng = Mp - (Mp - Mm) * (bftf - Fratio1) / (Fratio2 - Fratio1)
                         Mcy_web = Mp - (Mp - Mm) * (Wratio1 - Wratio2) / (Fratio3 - Wratio2)
                         Mcy_LTB = Mp - (Mp - Mm) * (MyB.Lb - Lp) / (Lr - Lp)
-                        Mn1 = Min(Mcy_flng, Mcy_web)
+                        Mn1 = Min(Mcy_LTB, Mcy_web)
                         Mn1 = Min(Mcy_flng, Mn1)
                         Muy_LRFD_2 = Mn1
                         MyEQ = "LRFD 2nd: Lr< Lb <=Lp', Cb=1.0"
+                    Else
+                        Muy_LRFD_2 = Min(Min(Mcy_flng, Mcy_web), Mm)
+                        MyEQ = "LRFD 2nd: Non-compact Lb > Lr, Cb=1.0"
                     End If
                 End If
                 ' Rolled, channel and custom sections leave here. Every other type, including
@@ -574,7 +588,7 @@ Check_Rt_B415_1:
 
 
             TempS = "Dead Load Moments: MxDL= " & Round(MyL.MxDL, 2) & " k-ft, " _
-                    & "MyDL= " & Round(MyL.MyDL) & " k-ft"
+                    & "MyDL= " & Round(MyL.MyDL, 2) & " k-ft"
             ResultS = ResultS & TempS & vbCrLf
             TempS = Check_KLR(MyS, MyL, MyB)
             ResultS = ResultS & TempS
@@ -732,8 +746,11 @@ Check_Rt_B415_1:
                 Wratio1 = MyS.D / MyS.tP
                 Wratio2 = 0.11 * MyS.E / MyS.Fy
                 If Wratio1 <= Wratio2 Then
-                    WebIsCompact = 1
-                    FlangeIsCompact = 1
+                    WebIsCompact = 0
+                    FlangeIsCompact = 0
+                Else
+                    WebIsCompact = 2
+                    FlangeIsCompact = 2
                 End If
                 'Compactness in bendig for pipe
                 'LRFD page 47/88
