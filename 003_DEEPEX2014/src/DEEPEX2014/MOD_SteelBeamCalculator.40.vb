@@ -97,7 +97,7 @@ Partial Module MOD_SteelBeamCalculator
                     Vc = Vz * Pcw * MyI.ConvFY
                     MyCalc.Add_TwoParameterMultiply("V", "zc.web", "A", "vz", "p", "cw", CStr(Math.Round(Vc, MyI.RoundF)), MyI.UnitF)
                     VczPl = Math.Min(VczPl, Vc)
-                    MyCalc.Add_TwoParameterMinComma("V", "z.RD", "V", "z.RD", "V", "zc.web", CStr(Math.Round(VczPl, MyI.RoundF)), MyI.RoundF)
+                    MyCalc.Add_TwoParameterMinComma("V", "z.RD", "V", "z.RD", "V", "zc.web", CStr(Math.Round(VczPl, MyI.RoundF)), MyI.UnitF)
 
                 End If
 
@@ -138,6 +138,8 @@ Partial Module MOD_SteelBeamCalculator
                     NT = S.A * FyFull * MyI.ConvFY
                     MyCalc.Add_TwoParameterMultiply("N", "cRD", "A", "st", "F", "y", CStr(Math.Round(NT, MyI.RoundF)), MyI.UnitF & " Eq. 6.10")
 
+                    Mcx = Mcxx
+                    Mcy = Mcyy
                     B.MaX = Mcx
                     B.MaY = Mcy
 
@@ -241,7 +243,7 @@ Partial Module MOD_SteelBeamCalculator
             P = MyL.P
 
             Select Case S.Type
-                Case 0
+                Case 0, 4
                     WebClass = HK2021_Classify_WebClass(S, FyFull, MyI.UnitSystem, MyCalc, MyI)
                     FlangeClass = HK2021_Classify_FlangeClass(S, FyFull, MyI.UnitSystem, MyCalc, MyI, False, IsWelded)
                     ' The section takes the worse (higher) class of its web and flange.
@@ -363,7 +365,7 @@ Partial Module MOD_SteelBeamCalculator
             ' gives 8.33.
             C = 0.5 * S.bf / S.tf
 
-            MyCalc.Add_TwoParameterFractionExtended("b/T = 0.5 bf/tf", "", "0.5 b", "f", "", "t", "w", "", CStr(Math.Round(C, 3)), " ", Math.Round(S.T, MyI.RoundDX), 1, 1.0#, Math.Round(S.tw, MyI.RoundDX))
+            MyCalc.Add_TwoParameterFractionExtended("b/T = 0.5 bf/tf", "", "0.5 b", "f", "", "t", "f", "", CStr(Math.Round(C, 3)), " ", Math.Round(0.5 * S.bf, MyI.RoundDX), 1, 1.0#, Math.Round(S.tf, MyI.RoundDX))
 
             ' The same inclusive class boundaries apply as in the web check.
             If C > B1 And C <= B2 Then
