@@ -8,7 +8,7 @@ Partial Module MOD_SteelBeamCalculator
 
         ''' <summary>
         ''' Classifies a channel and writes each step to MyCalc. Three ratios are reported, but only
-        ''' tf_c decides the class.
+        ''' tw_c decides the class.
         ''' </summary>
         Private Function HK2021_Classify_ChannelClass(ByRef S As SteelBeam, ByRef Fy As Double, ByRef MyU As Integer, ByRef MyCalc As MyXML_Result, ByRef MyI As ProjectInformation) As Integer
             Dim MyLimit_Class3 As Double               ' class 3 Limit
@@ -41,7 +41,7 @@ Partial Module MOD_SteelBeamCalculator
             MyCalc.Add_TwoParameterMultiply("Channel class 3 combined limit, LIM", "3", "40", "", GREEK_Epsilon, "", Math.Round(MyLimit_Class3, 3), ", Table 7.1")
 
             ' STEP 4 calculate tf_limit_class3 and tw_limit_class3,T_limit_class3 as per table 7.1
-            tf_c = S.T / S.tw            'Table 7.1
+            tf_c = S.bf / S.tf            'Table 7.1
             MyCalc.Add_TwoParameterFractionExtended("b/t", "", "B", "f", "", "t", "f", "", Math.Round(tf_c, 3), " ", Math.Round(S.bf, MyI.RoundDX), 1, 1, Math.Round(S.tf, MyI.RoundDX))
             tw_c = S.T / S.tw        'Table 7.1
             MyCalc.Add_TwoParameterFractionExtended("d/t = T/tw", "", "T", "", "", "t", "w", "", Math.Round(tw_c, 3), " ", Math.Round(S.T, MyI.RoundDX), 1, 1, Math.Round(S.tw, MyI.RoundDX))
@@ -53,7 +53,7 @@ Partial Module MOD_SteelBeamCalculator
             ' Only class 3 or 4 can come out here, because the one ratio is checked against the
             ' single limit of 40 x Epsilon. The default of 1 is therefore always replaced, and a
             ' ratio equal to the limit stays class 3.
-            If tf_c > MyLimit_Class3 Then
+            If tw_c > MyLimit_Class3 Then
                 [MyClass] = 4
                 MyCalc.Add_SimpleText("T/tw greater than Web class 3 limit. Web classified as Class 4")
             Else
