@@ -222,10 +222,11 @@ Partial Module MOD_SteelBeamCalculator
             ' with the adjusted MaxPrime.
             MyB.MaX = MaxPrime
             If MyB.StressCheck > 1 Then
-                S = ">1.0 Section not adequate."
+                S = S & ">1.0 Section not adequate."
             Else
-                S = "<=1.0 Section adequate."
+                S = S & "<=1.0 Section adequate."
             End If
+            MyResult = MyResult & S
         End Sub
 
     End Class
