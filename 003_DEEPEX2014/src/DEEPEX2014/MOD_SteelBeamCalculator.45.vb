@@ -217,12 +217,11 @@ DoWebClassification:
 
                 ACur = MyS.bf / MyS.tf
                 MyCalc.Add_TwoParameterFraction(GREEK_Lamda, "f", "b", "f", "t", "f", Round(ACur, 3), " channel flange slenderness ratio")
-                ' Class 1 and Class 2 share the 525 limit. A box flange or web can never come out
-                ' as Class 2.
-                lamda1 = 525 / Sqrt(Fyf)
+                ' The Class 1, Class 2 and Class 3 limits use 420, 525 and 670.
+                lamda1 = 420 / Sqrt(Fyf)
                 lamda2 = 525 / Sqrt(Fyf)
                 lamda3 = 670 / Sqrt(Fyf)
-                MyCalc.Add_FractionSimple(GREEK_Lamda, "f1", "", "525", "", "", "", "f", "yMPa", "0.5", "", Round(lamda1, 3), " Class 1 flange slenderness limit")
+                MyCalc.Add_FractionSimple(GREEK_Lamda, "f1", "", "420", "", "", "", "f", "yMPa", "0.5", "", Round(lamda1, 3), " Class 1 flange slenderness limit")
                 MyCalc.Add_FractionSimple(GREEK_Lamda, "f2", "", "525", "", "", "", "f", "yMPa", "0.5", "", Round(lamda2, 3), " Class 2 flange slenderness limit")
                 MyCalc.Add_FractionSimple(GREEK_Lamda, "f3", "", "670", "", "", "", "f", "yMPa", "0.5", "", Round(lamda3, 3), " Class 3 flange slenderness limit")
                 If ACur <= lamda1 Then
