@@ -202,8 +202,8 @@ Partial Module MOD_SteelBeamCalculator
                         ' instead of Mpx.
                         If Mu > 0.67 * Myx Then
                             MyCalc.Add_SimpleText("Mu greater than 0.67 Myx")
-                            Mcrx = 1.035 * Mpx * (1 - 0.28 * Myx / Mu)
-                            MyCalc.Add_SimpleEqual("M", "rx", "0.9 1.15 Mpx (1 - 0.28 Myx/Mu) = ", Math.Round(Mcrx, MyI.RoundM) & MyI.UnitM)
+                            Mcrx = 1.035 * Myx * (1 - 0.28 * Myx / Mu)
+                            MyCalc.Add_SimpleEqual("M", "rx", "0.9 1.15 Myx (1 - 0.28 Myx/Mu) = ", Math.Round(Mcrx, MyI.RoundM) & MyI.UnitM)
                             Mcrx = Math.Min(Mcrx, 0.9 * Myx)
                             MyCalc.Add_TwoParameterMinComma("M", "rx", "M", "rx", "0.9 M", "yx", Math.Round(Mcrx, MyI.RoundM), MyI.UnitM)
                         Else
@@ -214,8 +214,8 @@ Partial Module MOD_SteelBeamCalculator
                         MyCalc.Add_SimpleText("Class 4 section")
                         If Mu > 0.67 * Myx Then
                             MyCalc.Add_SimpleText("Mu greater than 0.67 Myx")
-                            Mcrx = 1.035 * Mpx * (1 - 0.28 * Myx / Mu)
-                            MyCalc.Add_SimpleEqual("M", "rx", "0.9 1.15 Mpx (1 - 0.28 Myx/Mu) = ", Math.Round(Mcrx, MyI.RoundM) & MyI.UnitM)
+                            Mcrx = 1.035 * Myx * (1 - 0.28 * Myx / Mu)
+                            MyCalc.Add_SimpleEqual("M", "rx", "0.9 1.15 Myx (1 - 0.28 Myx/Mu) = ", Math.Round(Mcrx, MyI.RoundM) & MyI.UnitM)
                             Mcrx = Math.Min(Mcrx, 0.9 * Myx)
                             MyCalc.Add_TwoParameterMinComma("M", "rx", "M", "rx", "0.9 M", "yx", Math.Round(Mcrx, MyI.RoundM), MyI.UnitM)
                         Else
