@@ -568,9 +568,9 @@ Partial Module MOD_SteelBeamCalculator
 
                             End If
 
-                            ' Nothing on this path has assigned RatMaxStress yet, so it still
-                            ' holds 0 and the result here equals RatMaxStress3_Test.
-                            RatMaxStress = Math.Max(RatMaxStress, RatMaxStress3_Test)
+                            ' The governing ratio is the larger of the moments-only check and the
+                            ' combined ratio.
+                            RatMaxStress = Math.Max(RatMaxStress1, RatMaxStress3_Test)
 
                             'summarize rat
                             With MyCalc
@@ -727,11 +727,11 @@ Partial Module MOD_SteelBeamCalculator
                             End With
 
                             'return larger value
-                            RatMaxStress = Math.Max(RatMaxStress2, RatMaxStress)
+                            RatMaxStress = Math.Max(RatMaxStress2, RatMaxStress1)
 
 
-                            ' RatMaxStress was not assigned earlier on the pipe path, so the max
-                            ' above is RatMaxStress2 alone.
+                            ' The max above is the larger of the moments-only check and the
+                            ' resultant interaction.
                             With MyCalc
 
                                 m15 = "rat"
