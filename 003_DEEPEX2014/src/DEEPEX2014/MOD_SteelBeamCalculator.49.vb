@@ -142,7 +142,7 @@ Partial Module MOD_SteelBeamCalculator
                 Dim Mdz As Double, Mdy As Double
 
                 Mdz = IS800_Moment_Mdz(S, B_Shear, Ft, C, MyI, y2, Y, C.GammaM0, MyCalc, N, Vzplrd, L.Vx, B)  ' EC3 clause 6.2.5.(3) 
-                Mdy = IS800_Moment_Mdy(S, B_Shear, Ft, C, MyI, y2, Y, C.GammaM0, MyCalc, N, Vzplrd, L.Vx, B)
+                Mdy = IS800_Moment_Mdy(S, B_Shear, Ft, C, MyI, y2, Y, C.GammaM0, MyCalc, N, Vyplrd, L.Vy, B)
 
                 Dim Mndz As Double, Mndy As Double
                 ' Class 1 and 2 sections use the moment capacity reduced for axial load. A
