@@ -145,8 +145,7 @@ Partial Module MOD_SlopeStabl
             Dim LastSoilTreatment As String
             'Do the custom Line Loads
             If DS.LineLoads.Count > 0 Then
-                ' An exception in one line load stops the remaining line loads, and the moment
-                ' summed so far is kept.
+                ' An exception in a line load is passed to the caller.
                 Try
                     For ii As Integer = 0 To DS.LineLoads.Count - 1
                         If DS.LineLoads(ii).IsActive(MyN) Then
@@ -162,7 +161,7 @@ Partial Module MOD_SlopeStabl
 
                     Next
                 Catch ex As Exception
-                    'guessing something is out there
+                    Throw
                 End Try
             End If
             ' Count is converted to Boolean here, so any nonzero count enters the block.
@@ -178,7 +177,7 @@ Partial Module MOD_SlopeStabl
 
                     Next
                 Catch ex As Exception
-                    'guessing nothing is out there
+                    Throw
                 End Try
             End If
 
@@ -670,8 +669,7 @@ Partial Module MOD_SlopeStabl
             Dim Qs As Double = 0
             Dim Qstemp As Double
             Dim QsTotal As Double
-            ' An exception in one support stops the remaining supports, and the total summed so
-            ' far is returned.
+            ' An exception in a support is passed to the caller.
             Try
                 For i = 0 To DS.Supports.Count - 1
                     ' Qs is reset for each support so that inactive supports add nothing.
@@ -690,7 +688,7 @@ Partial Module MOD_SlopeStabl
 
                 Next
             Catch ex As Exception
-
+                Throw
             End Try
 
             Return QsTotal
