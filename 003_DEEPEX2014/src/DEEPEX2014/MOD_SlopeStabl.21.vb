@@ -18,8 +18,8 @@ Partial Module MOD_SlopeStabl
             ' RES_FS is overwritten by each load's factor before that load is applied.
             Dim RES_FS As Double = 1.0#
             Try
-                ' A nonzero Count counts as True. An exception inside a Try stops the remaining
-                ' loads of that kind only, and the next kind of load still runs.
+                ' A nonzero Count counts as True. An exception in a line load or strip is passed
+                ' to the caller; one in a footing stops the remaining footings only.
                 If MyL.Count Then
                     For Z = 0 To MyL.Count - 1
                         If MyL(Z).IsActive(MyN) Then
@@ -33,6 +33,7 @@ Partial Module MOD_SlopeStabl
                     Next
                 End If
             Catch ex As Exception
+                Throw
             End Try
 
             'Set Surcharge Loads on Slices
@@ -50,6 +51,7 @@ Partial Module MOD_SlopeStabl
                     Next
                 End If
             Catch ex As Exception
+                Throw
             End Try
 
             'Set Footing Loads on Slices
@@ -109,6 +111,7 @@ Partial Module MOD_SlopeStabl
                     Next
                 End If
             Catch ex As Exception
+                Throw
             End Try
 
             'Set Surcharge Loads on Slices
@@ -128,6 +131,7 @@ Partial Module MOD_SlopeStabl
                     Next
                 End If
             Catch ex As Exception
+                Throw
             End Try
 
             'Set Footing Loads on Slices
