@@ -223,7 +223,7 @@ Partial Module MOD_SlopeStabl
                 Next
 
             Catch ex As Exception
-
+                Throw
             End Try
 
         End Sub
