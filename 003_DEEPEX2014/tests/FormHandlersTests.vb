@@ -34,6 +34,8 @@ Public Class FormHandlersTests
         UC.GetMethod("SetNewUnitConversions", BF).Invoke(Nothing, ua)
         U.SetValue(Nothing, ua(0))
         MOD_ConcreteCode.SetDefaultConcreteCodes()
+        ' the load type names, which the start sets after the unit conversions
+        MOD_LoadTypes.LoadType.ResetLoadTypeDescriptions(MOD_LoadTypes.LoadType.LoadType_Describe)
         ' the start passes the field ByRef; through reflection the new array comes back at the end
         Dim P = MOD_3D_Project.Project3D
         P.DesignSections = {New MOD_DesignSectionClass.DesignSection}
