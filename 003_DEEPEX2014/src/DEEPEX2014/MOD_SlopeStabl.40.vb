@@ -139,23 +139,22 @@ Partial Module MOD_SlopeStabl
 
             'UtF
             If S.UtF <> 0.0# Then
-                ' Starts at the origin rather than at the tip of the support vectors. The
-                ' following segments continue from this vector's tip.
-                xa(0) = 0.0#
-                ya(0) = 0.0#
-                xa(1) = -S.UtF * Math.Sin(aT)
-                ya(1) = -S.UtF * Math.Cos(aT)
+                ' Starts at the tip of the previous vector, as in the path built by
+                ' GenerateSliceForcePolygonPathNew.
+                xa(0) = xa(1)
+                ya(0) = ya(1)
+                xa(1) = xa(0) - S.UtF * Math.Sin(aT)
+                ya(1) = ya(0) - S.UtF * Math.Cos(aT)
                 curve = New correlationControl.GraphCurve("Top water force= " & CStr(Math.Round(S.UtF, 3)) & strUnit, Color.Blue, xa, ya)
                 graph.addCurve(curve)
             End If
             'uTwave
             If S.uTwave <> 0.0# Then
-                ' Also starts at the origin, so when both top forces are nonzero only the wave
-                ' vector's tip carries on to the next segment.
-                xa(0) = 0.0#
-                ya(0) = 0.0#
-                xa(1) = -S.uTwave * Math.Sin(aT)
-                ya(1) = -S.uTwave * Math.Cos(aT)
+                ' Also starts at the tip of the previous vector.
+                xa(0) = xa(1)
+                ya(0) = ya(1)
+                xa(1) = xa(0) - S.uTwave * Math.Sin(aT)
+                ya(1) = ya(0) - S.uTwave * Math.Cos(aT)
                 curve = New correlationControl.GraphCurve("Top wave force= " & CStr(Math.Round(S.uTwave, 3)) & strUnit, Color.BlueViolet, xa, ya)
                 graph.addCurve(curve)
             End If
