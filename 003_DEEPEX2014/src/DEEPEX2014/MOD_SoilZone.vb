@@ -252,6 +252,7 @@ MyNEXT:
                     Dim pLight As New System.Drawing.Pen(Color.LightGray)
                     pLight.DashStyle = Drawing2D.DashStyle.Dash
                     g.DrawPath(pLight, GP)
+                    pLight.Dispose()
                     ' The fill needs at least three clipped points and a stage with soil entries;
                     ' MyK is -1 when there are none.
                     If PGround.Count > 2 And MyK >= 0 Then
@@ -273,15 +274,19 @@ MyNEXT:
                             If ShowTransparentB Then myCOLOR = GetTransparentColor(TRANLEVEL, myCOLOR)
                             Dim myB As New System.Drawing.SolidBrush(myCOLOR)
                             g.FillPath(myB, GP2)
+                            myB.Dispose()
                             g.DrawPath(p, GP2)
                         Catch ex As Exception
                         End Try
+                        GP2.Dispose()
                     End If
                 End If
                 ' Hit testing uses the full outline, also for inactive zones and for parts above
                 ' the ground. It is refreshed only by drawing.
                 MyDetect.GRP = New Drawing2D.GraphicsPath()
                 MyDetect.GRP.AddPath(GP, False)
+                GP.Dispose()
+                p.Dispose()
             End If
         End Sub
         ''' <summary>
@@ -311,6 +316,7 @@ MyNEXT:
                     Dim pLight As New System.Drawing.Pen(Color.LightGray)
                     pLight.DashStyle = Drawing2D.DashStyle.Dash
                     g.DrawPath(pLight, GP)
+                    pLight.Dispose()
                     If PGround.Count > 2 And MyK >= 0 Then
                         Dim GP2 As New System.Drawing.Drawing2D.GraphicsPath
                         Dim PG2(PGround.Count - 1) As PointF
@@ -326,13 +332,17 @@ MyNEXT:
                             If ShowTransparentB Then myCOLOR = GetTransparentColor(TRANLEVEL, myCOLOR)
                             Dim myB As New Drawing2D.HatchBrush(MyHatch, myCOLOR)
                             g.FillPath(myB, GP2)
+                            myB.Dispose()
                             g.DrawPath(p, GP2)
                         Catch ex As Exception
                         End Try
+                        GP2.Dispose()
                     End If
                 End If
                 MyDetect.GRP = New Drawing2D.GraphicsPath()
                 MyDetect.GRP.AddPath(GP, False)
+                GP.Dispose()
+                p.Dispose()
             End If
         End Sub
         ''' <summary>
@@ -389,6 +399,7 @@ MyNEXT:
             ' so a zone split by the ground into separate pieces yields one piece.
             Dim itc_ = Clipper2Lib.Clipper.Intersect(G1, G2, Clipper2Lib.FillRule.NonZero, 2)
             Dim Pz As New List(Of ModMain.Dpoint)
+            If itc_.Count = 0 Then Return Pz
             For i = 0 To itc_(0).Count - 1
                 Pz.Add(New ModMain.Dpoint With {.X = itc_(0).Item(i).x, .Y = itc_(0).Item(i).y})
             Next
@@ -941,11 +952,11 @@ MyNEXT:
             If IsActive IsNot Nothing Then NN = IsActive.Count - 1
             If NN < nSTMAX Then
                 For i = NN + 1 To nSTMAX
-                    IsActive.Add(IsActive(NN))
+                    If IsActive.Count > 0 Then IsActive.Add(IsActive(IsActive.Count - 1)) Else IsActive.Add(True)
                 Next
             ElseIf NN > nSTMAX Then
-                For i = nSTMAX To NN + 1
-                    IsActive.Remove(i)
+                For i = NN To nSTMAX + 1 Step -1
+                    IsActive.RemoveAt(i)
                 Next
             End If
         End Sub
@@ -1322,6 +1333,7 @@ MyNEXT:
                                     PT.Add(New MOD_NodeClass.NODE With {.X = MyND.X, .Y = MyND.Y, .Z = zTOP})
                                 End If
                             Next
+                            SetMinMaxXY()
                         End If
                     End If
             End Select
