@@ -36,6 +36,8 @@ Partial Module MOD_SoilCodes
         s.FS_WS.SetValues(valW, 0)
 
         s.FS_CV.SetValues(valCV, 0)
+        s.FS_IC.SetValues(valICE, 0)
+        s.FS_ICA.SetValues(valICE, 0)
 
         s.FS_CT.SetValues(valI, 0)
         s.FS_CE.SetValues(valCF, 0)
