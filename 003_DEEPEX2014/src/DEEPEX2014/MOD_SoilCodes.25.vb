@@ -25,7 +25,7 @@ Partial Module MOD_SoilCodes
         ' Base row count. ReDim s(1, Count) gives Count + 1 rows. With 16 that is 17 slots, which
         ' holds the 17 rows always written in the English branch, from the seismic multiplier to
         ' the wall STR row.
-        Count = CANADIAN_CASE_3
+        Count = 16
         'Added 22/06/2020
         'Make place for the non-consequence factor
         If SC.AllowFSgeoUSER = False Then Count += 1
