@@ -840,7 +840,7 @@ Module MOD_SlurryTrench
                             If UseCustomQ = False Then Tp = Tp + (q * Ka(qql) * (VPh2 + VPh) * PassA * (Ls - (MySLcomb.EL(0) - MySLcomb.EL(J))) / Ls / 2)
                             If UseCustomQ Then
                                 delP = Pf / (Ls * PressureH * Math.Tan(((yj) * Math.PI) / 180.0#))
-                                Tp = Tp + (delP * Ka(0) * (VPh2 + VPh) * (Ls - (MySLcomb.EL(0) - MySLcomb.EL(J))) / Ls)
+                                Tp = Tp + (delP * Ka(qql) * (VPh2 + VPh) * (Ls - (MySLcomb.EL(0) - MySLcomb.EL(J))) / Ls)
                                 If UseCustomQ1 Then Tp = 0.0#
                             End If
 
@@ -1246,7 +1246,7 @@ Module MOD_SlurryTrench
                             Pub = (((PressureH - yy1) ^ 2) * gwt) / (2 * Math.Cos(((yj) * Math.PI) / 180.0#)) * MyLs
                         End If
                         If yy1 < 0.0# Then
-                            Pub = (((2 * PressureH) - (2 * yy1) + PressureH) * (PressureH - yy1) * gwt) / (2 * Math.Cos(((yj) * Math.PI) / 180.0#)) * MyLs
+                            Pub = ((PressureH - (2 * yy1)) * PressureH * gwt) / (2 * Math.Cos(((yj) * Math.PI) / 180.0#)) * MyLs
                         End If
                         Puby = (Pub * Math.Sin(((yj) * Math.PI) / 180.0#))
                         Pubx = (Pub * Math.Cos(((yj) * Math.PI) / 180.0#))
