@@ -1244,7 +1244,7 @@ Module MOD_Soil_Statistical_Calculator
         End Function
         ''' <summary>
         ''' Returns -1 when the code does not apply to the soil type, so no point is made. 4003 and
-        ''' 4004 need types 0, 3 or 4. 4001 and 4002 take the same Randolph path, for type 0 only.
+        ''' 4004 need types 0, 3 or 4. 4001 (Randolph) and 4002 (D'Appolonia) are for type 0 only.
         ''' 4005 needs type 2. 4000 and 4006 pick the correlation from the soil type themselves.
         ''' </summary>
         Public Function EstimateESPT(ByRef nSPT As Integer, ByRef nEfficiency As Double, ByRef MyDepth1 As Double, ByRef MySL As MODsoils.Soil, ByRef EQ_TYPE As Integer, ByRef MyI As ProjectInformation, ByRef MyXL As MOD_XmlResults.MyXML_Result, ByRef MySVE As Double, ByRef N1_60 As Double) As Double
@@ -1268,7 +1268,7 @@ Module MOD_Soil_Statistical_Calculator
                     End If
                 Case 4002
                     If MySL.SoilType = 0 Then
-                        FR = Soil_EST_E_RandolphNSPT(nSPT, 0.35, MyI, MyXL)
+                        FR = Soil_EST_E_DApollonia1970(nSPT, MyI, MyXL)
                     End If
                 Case 4005 'silt
                     If MySL.SoilType = 2 Then
