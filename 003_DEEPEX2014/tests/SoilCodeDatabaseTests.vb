@@ -97,4 +97,120 @@ Public Class SoilCodeDatabaseTests
         tm.Dispose()
         Assert.Empty(hidden)
     End Sub
+
+    ''' <summary>
+    ''' File > New's project (ft, kips; sand phi 30) with the slurry 2 ft and the water 1 ft above the
+    ''' trench top and a uniform surcharge of 0.5: the slurry force, the ponded-water uplift and the
+    ''' surcharge side term on the critical wedge 20 ft down, by hand.
+    ''' </summary>
+    <Fact>
+    Public Sub SlurryTrenchWithSlurryAndWaterAboveTheTopAndASurcharge()
+        Dim start As New FormHandlersTests()
+        Dim DS = Project3D.DesignSections(0)
+        DS.Staging(0).S(0).Water.Z = 1
+        ReDim MOD_SlurryTrench.SLcomb(0)
+        MOD_SlurryTrench.SLcomb(0) = New MOD_SlurryTrench.SlurryCombination
+        Dim SL = MOD_SlurryTrench.SLcomb(0)
+        SL.ResetSlurryCombination(SL, DS, 0, 0, Project3D)
+        SL.Dslurry = -2
+        SL.q = 0.5
+        Dim closer = FormHandlersTests.CloseMessageBoxes()
+        Try
+            Call New MOD_SlurryTrench.SlurryCombination().AnalyzeTrenchStabilityT(MOD_SlurryTrench.SLcomb, Project3D.DesignSections, Project3D)
+        Finally
+            closer.Dispose()
+        End Try
+        Assert.True(SL.SLcombIsCalculated)
+        Dim k = Array.IndexOf(SL.EL, -20.0)
+        Dim H = 20.0, L = 18.0, a = SL.ThetaPanel(k) * Math.PI / 180
+        Assert.Equal(0.07 * H * (H + 4) / 2 * L, SL.MyPf(k), 6)
+        Assert.Equal(0.0624 * H * (H + 2) / 2 / Math.Cos(a) * L, SL.MyPub(k), 6)
+        ' Ka = 1 - sin 30 on each 2 ft strip of the wedge side within the panel length of the top
+        Dim Tp = 0.0
+        For J = 1 To 9
+            Tp += 0.5 * 0.5 * ((H - 2 * (J - 1)) + (H - 2 * J)) * Math.Tan(a) * 2 * (L - 2 * J) / L / 2
+        Next
+        Assert.Equal(Tp, SL.MyTp(k), 6)
+    End Sub
+
+    ''' <summary>A 3D soil zone's stage flags follow the stage count; a zone wholly above the ground clips to nothing.</summary>
+    <Fact>
+    Public Sub SoilZoneStageFlagsAndAZoneAboveTheGround()
+        Dim Z As New MOD_SoilZone.SoilZone3D
+        Z.AddStage(2)
+        Assert.Equal({True, True, True}, Z.IsActive.ToArray)
+        Z.IsActive.Clear()
+        Z.IsActive.AddRange({True, False, True, False, True})
+        Z.AddStage(1)
+        Assert.Equal({True, False}, Z.IsActive.ToArray)
+        Dim zone As New List(Of ModMain.Dpoint) From {New ModMain.Dpoint With {.X = 2, .Y = 5}, New ModMain.Dpoint With {.X = 8, .Y = 5}, New ModMain.Dpoint With {.X = 8, .Y = 9}, New ModMain.Dpoint With {.X = 2, .Y = 9}}
+        Assert.Empty(New MOD_SoilZone.SoilZone().BooleanIntersectSurfaces({0.0, 20.0}, {0.0, 0.0}, zone))
+    End Sub
+
+    ''' <summary>Factors the standard combinations give, as the code tables build them.</summary>
+    <Fact>
+    Public Sub StandardCombinationsGiveTheirOwnFactors()
+        Dim start As New FormHandlersTests()
+        ' Greek DA-3 (slope only): anchor skin from its own Su factor
+        Assert.Equal(1.4, SoilCodes(4).S(2).F_Qskin)
+        ' CSA S6-19: ULS 6 is the implicit seismic combination
+        Dim CSA As New MOD_SoilCodes.General_SoilCode(0)
+        Set_Canadian_CSA_S6_19(CSA, 1)
+        Dim U6 = CSA.S.First(Function(c) c.Name = "ULS 6")
+        Assert.Equal({0.0, 1.3}, {U6.F_LV, U6.FS_IC.ValMax})
+        ' EC7 (2023) case C: water drives with the permanent-load factor
+        Dim EC7 As New MOD_SoilCodes.General_SoilCode(0)
+        Set_EC7_2023_StandardCodes(EC7)
+        Assert.Equal(1.35, EC7.S(2).F_WaterDR, 9)
+        ' BS 6349 case 76 keeps its own dead-load factors
+        Dim B As New MOD_SoilCodes.SoilCodeCase
+        SetAASHTOcaseFactors(B, 76)
+        Assert.Equal({1.2, 0.9}, {B.FS_DeadLoad.ValMax, B.FS_DeadLoad.ValMin})
+        ' AREMA allowable stress: Group I has no wind, Group II + ICE has ice and no centrifugal force
+        Dim A1 As New MOD_SoilCodes.SoilCodeCase, A8 As New MOD_SoilCodes.SoilCodeCase
+        SetAREMAcomboSetASD(A1, 62)
+        SetAREMAcomboSetASD(A8, 69)
+        Assert.Equal(0.0, A1.FS_WS.ValMax)
+        Assert.Equal({1.0, 0.0}, {A8.FS_IC.ValMax, A8.FS_CE.ValMax})
+    End Sub
+
+    ''' <summary>
+    ''' A combination's factors edited in the load combination form, copied, and the pile resistance
+    ''' factors saved and opened twice, keep what was given.
+    ''' </summary>
+    <Fact>
+    Public Sub EditedCombinationFactorsAreKept()
+        Dim S As New MOD_SoilCodes.SoilCodeCase
+        S.HasFloodFactor = True
+        SetValuesToSoilCaseLoadFactors(52, S, 2.0, 0.5)
+        Assert.Equal({2.0, 0.5}, {S.FS_FLOOD_COASTAL.ValMax, S.FS_FLOOD_COASTAL.ValMin})
+        Dim C = S.Clone
+        Assert.Equal(2.0, C.ReturnFloodWallFactor(True))
+        C.FS_AccidentalEC7.ValMax = 9
+        Assert.NotEqual(9.0, S.FS_AccidentalEC7.ValMax)
+        Dim P As New MOD_SoilCodes.Pile_ResistaceFactorsAASHTO
+        P.SetCANADIAN_Micropile_NBCC2005()
+        For n = 1 To 2
+            Dim sb As New System.Text.StringBuilder
+            Using w = System.Xml.XmlWriter.Create(sb)
+                P.WriteToXML(w)
+            End Using
+            Dim d As New System.Xml.XmlDocument
+            d.LoadXml(sb.ToString)
+            P = New MOD_SoilCodes.Pile_ResistaceFactorsAASHTO
+            P.ReadFromXML(d.DocumentElement)
+        Next
+        Assert.Equal(2, P.Sets.Count)
+        Assert.Equal({0.4, 0.4}, {P.Sets(1).SideResist, P.Sets(1).TipResist})
+    End Sub
+
+    ''' <summary>E from SPT for a sand by D'Appolonia (1970), as the estimation set offers it: 18 + 0.75 N MPa.</summary>
+    <Fact>
+    Public Sub DappoloniaModulusIsOfferedAndUsed()
+        Assert.Contains(MOD_SoilEquationList.SoilEquationReferenceList.E_Dappolonia_1970, MOD_SoilEquationList.SoilEquationReferenceList.ReturnListOfElasticityEquations())
+        Dim Sand As New MODsoils.Soil(False) With {.SoilType = 0}
+        Dim I As New ProjectInformation With {.UnitSystem = 2}
+        Dim E = New MOD_Soil_Statistical_Calculator.SoilStatistic().EstimateESPT(20, 60, 1, Sand, 4002, I, New MOD_XmlResults.MyXML_Result, 0, 0)
+        Assert.Equal(33000.0, E, 6)
+    End Sub
 End Class
