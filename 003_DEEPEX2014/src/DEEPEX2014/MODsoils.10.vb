@@ -229,7 +229,7 @@ Partial Module MODsoils
         Dim e50 As Double
         Dim SuPSF As Double = Su
         If MyU > 1 Then
-            SuPSF = SuPSF * (UnitConvert(0).c / UnitConvert(MyU - 1).c)
+            SuPSF = SuPSF * (UnitConvert(MyU - 1).c / UnitConvert(0).c)
         End If
         Dim Xval(7) As Double
         Dim Yval(7) As Double
