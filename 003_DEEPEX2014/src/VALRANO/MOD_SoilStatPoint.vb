@@ -93,12 +93,11 @@ Module MOD_SoilStatPoint
             Dim y As Double = 0
             c = v.Count - 1
             For i = 0 To c
-                ' Math.Sqrt of a square is the absolute difference, so this sums |VAL - AVE| and
-                ' the result is the mean absolute deviation, not a standard deviation. For values
-                ' 2, 4, 6 with AVE 4 the sum is 2 + 0 + 2 = 4, giving 4 / 3 = 1.333.
-                y = y + Math.Sqrt((v(i).VAL - AVE) ^ 2)
+                ' This sums squared deviations, divided by the count below. For values 2, 4, 6
+                ' with AVE 4 the sum is 4 + 0 + 4 = 8, giving Sqrt(8 / 3) = 1.633.
+                y = y + (v(i).VAL - AVE) ^ 2
             Next
-            FindStandardDeviation = y / (c + 1)
+            FindStandardDeviation = Math.Sqrt(y / (c + 1))
         End Function
 
 
