@@ -73,4 +73,26 @@ Public Class SoilStatisticsTests
         Assert.Equal(20.0, G.v(0).VAL, 6)
     End Sub
 
+    <Fact>
+    Public Sub PlanMapOfAZeroHeightRangeAveragesTheCorrectedRange()
+        ' Top and bottom both 0: the range becomes the first layer of boring 1 (EL 0) down 10 (3.5
+        ' in SI), so the friction angles at EL -3 of the three borings make three map points.
+        Dim B As New List(Of MOD_BoringClass.Boring) From {New MOD_BoringClass.Boring(False)}
+        Dim S As New MOD_SoilStatisticalSettings.SoilEstimationSet
+        Dim R As New MOD_SoilStatisticalSettings.SoilEstimateResultsGroup With {.TypeParameter = 0}
+        Dim XY = {{0.0, 0.0}, {10.0, 0.0}, {0.0, 10.0}}
+        For J As Integer = 1 To 3
+            Dim Bj As New MOD_BoringClass.Boring(False)
+            Bj.X = XY(J - 1, 0)
+            Bj.Y = XY(J - 1, 1)
+            Bj.MyLayers(1).EL = 0
+            B.Add(Bj)
+            R.v.Add(New MOD_SoilStatPoint.SoilStatPoint With {.VAL = 28 + 2 * J, .z = -3, .BoringIndex = J, .ItemType = 0})
+        Next
+        S.RES.Add(R)
+        Dim M As New MOD_SoilStatPlanMap.SoilStatPlanMap With {.ItemType = 0}
+        M.GenerateFromSet(S, B, New MODprojectInfo.ProjectInformation)
+        Assert.Equal(3, M.PT.Count)
+    End Sub
+
 End Class
