@@ -50,6 +50,12 @@ Partial Module MOD_Supports
                         VRfactored(j) = VRfactored(k)
                         VultL(j) = VultL(k)
                         VultR(j) = VultR(k)
+                        RmaxDYNAMIC(j) = RmaxDYNAMIC(k)
+                        RminDYNAMIC(j) = RminDYNAMIC(k)
+                        FxBasic(j) = FxBasic(k)
+                        uBottom(j) = uBottom(k)
+                        CapGEOcalc(j) = CapGEOcalc(k)
+                        CapSTRcalc(j) = CapSTRcalc(k)
                     Catch ex As Exception
 
                     End Try
