@@ -1,0 +1,148 @@
+Imports DEEPEX2014
+
+''' <summary>
+''' Stages: adding, deleting and inserting a stage for the items that hold per-stage data, the
+''' staged activation of an item, copying stage methods, and the ground intersections of a line.
+''' </summary>
+Public Class StagesTests
+
+    <Fact>
+    Public Sub StagedActivationKeepsOneBreakpointPerStage()
+        ' Set from stage 0 on an item whose only breakpoint is at stage 0: the breakpoint changes.
+        Dim A As New MOD_StageItemActive.ItemActiveStateManager
+        A.SetActiveAll(True)
+        A.DeactivateFromStage(0)
+        Assert.False(A.IsActive(0))
+
+        ' Activated from stage 3 with no breakpoints yet: inactive before 3, active from 3 on.
+        Dim B As New MOD_StageItemActive.ItemActiveStateManager
+        B.ActivateFromStage(3)
+        Assert.False(B.IsActive(2))
+        Assert.True(B.IsActive(3))
+
+        ' Deactivated up to stage 2 over a single stage-0 breakpoint: inactive 0 to 2, active from 3.
+        Dim C As New MOD_StageItemActive.ItemActiveStateManager
+        C.SetActiveAll(True)
+        C.DeactivateToStage(2)
+        Assert.False(C.IsActive(0))
+        Assert.True(C.IsActive(3))
+    End Sub
+
+    <Fact>
+    Public Sub InsertedStageMovesLaterBreakpointsByOne()
+        ' Active in stages 0 to 2, inactive from 3. A stage inserted after stage 1 makes it
+        ' active in 0 to 3 and inactive from 4.
+        Dim A As New MOD_StageItemActive.ItemActiveStateManager
+        A.SetActiveAll(True)
+        A.SetActiveOnStage(3, False)
+        A.InsertStage(1)
+        Assert.True(A.IsActive(2))
+        Assert.True(A.IsActive(3))
+        Assert.False(A.IsActive(4))
+    End Sub
+
+    <Fact>
+    Public Sub NewStageTakesTheSupportsThermalInputOfThePreviousStage()
+        Dim SP As New MOD_Supports.Support
+        MOD_Supports.Redim_Support_Nstages(SP, 0, 0)
+        SP.ThermalE(0) = 200000
+        SP.Temperature(0) = 25
+        Dim L As New List(Of MOD_Supports.Support) From {SP}
+        MOD_Stages.AddStageForSupports(L, 1)
+        Assert.Equal(200000.0, SP.ThermalE(1), 9)
+        Assert.Equal(25.0, SP.Temperature(1), 9)
+    End Sub
+
+    <Fact>
+    Public Sub DeletedStageMovesTheSupportsCapacitiesDown()
+        ' Stages 0 to 2 with capacities 1, 2, 3: deleting stage 0 leaves 2, 3, the same for the
+        ' support routine and for a support element's own support.
+        Dim SP As New MOD_Supports.Support
+        MOD_Supports.Redim_Support_Nstages(SP, 2, 0)
+        Dim SE As New MOD_Supports.Support
+        MOD_Supports.Redim_Support_Nstages(SE, 2, 0)
+        For i As Integer = 0 To 2
+            SP.CapGEOcalc(i) = i + 1 : SP.RmaxDYNAMIC(i) = i + 1
+            SE.CapGEOcalc(i) = i + 1 : SE.RmaxDYNAMIC(i) = i + 1
+        Next
+        MOD_Stages.Del_Stage_Support(SP, 0, 2)
+        SE.DeleteStage(0, 2)
+        Assert.Equal({2.0, 3.0}, SP.CapGEOcalc)
+        Assert.Equal({2.0, 3.0}, SP.RmaxDYNAMIC)
+        Assert.Equal({2.0, 3.0}, SE.CapGEOcalc)
+        Assert.Equal({2.0, 3.0}, SE.RmaxDYNAMIC)
+    End Sub
+
+    <Fact>
+    Public Sub DeletedStageMovesTheWallsArchPressuresDown()
+        ' Stages 0 to 2 with arch pressures 1, 2, 3 at node 0: deleting stage 0 leaves 2, 3.
+        Dim W As New MOD_WallResults.WallResults
+        W.RedimWallResults(2, 1)
+        For i As Integer = 0 To 2
+            W.ArchPressI(0, i) = i + 1
+        Next
+        MOD_Stages.Del_Stage_Wall(W, 0, 2)
+        Assert.Equal(1, W.ArchPressI.GetUpperBound(1))
+        Assert.Equal(2.0, W.ArchPressI(0, 0), 9)
+        Assert.Equal(3.0, W.ArchPressI(0, 1), 9)
+    End Sub
+
+    <Fact>
+    Public Sub DeletingAStageRemovesItOnceFromSupportElements()
+        ' Three stages; a support element prestressed 10, 20, 30. Deleting stage 1 leaves 10, 30.
+        Dim start As New FormHandlersTests()
+        Dim P3 = MOD_3D_Project.Project3D
+        Dim DS = P3.DesignSections(0)
+        DeepCommandCenter.AddStageDS(DS, P3)
+        DeepCommandCenter.AddStageDS(DS, P3)
+        Dim E As New MOD_SupportElement.SupportElement
+        For i As Integer = 0 To 2
+            E.StageInput.Add(New MOD_SupportElement.SupportElementStageParameters With {.Prestress = 10 * (i + 1)})
+        Next
+        DS.SupportElements.Add(E)
+        Dim closer = FormHandlersTests.CloseMessageBoxes()
+        MOD_Stages.DeleteStage(1, DS, P3)
+        closer.Dispose()
+        Assert.Equal({10.0, 30.0}, E.StageInput.Select(Function(s) s.Prestress).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub CopyingMethodsKeepsTheAnalysisTypeWhenAsked()
+        Dim A As New MOD_StageClass.Stage With {.AnalysisType = 1}
+        Dim B As New MOD_StageClass.Stage With {.AnalysisType = 0}
+        A.Copy_Methods(B, True, True, False, True, True)
+        Assert.Equal(0, B.AnalysisType)
+    End Sub
+
+    <Fact>
+    Public Sub FacePointBelowAnElevationNamesThePointAfterTheCrossedSegment()
+        ' Right surface (0,0), (5,0), (10,-5), (20,-10): EL -7 crosses the third segment, so the
+        ' next point is 3.
+        Dim ST As New MOD_StageClass.Stage
+        ST.SurfaceR = {New Dpoint With {.X = 0, .Y = 0}, New Dpoint With {.X = 5, .Y = 0},
+                       New Dpoint With {.X = 10, .Y = -5}, New Dpoint With {.X = 20, .Y = -10}}
+        Dim PT As New Dpoint
+        Dim iNext As Integer
+        Assert.True(ST.PointClosestToELFound(0, -7, 1, PT, iNext))
+        Assert.Equal(14.0, PT.X, 9)
+        Assert.Equal(3, iNext)
+    End Sub
+
+    <Fact>
+    Public Sub LevelLineFindsLevelGroundAtItsElevation()
+        ' A level line at Y 0 under the left ground at Y 10 never meets it.
+        Dim ST As New MOD_StageClass.Stage
+        ST.SurfaceL = {New Dpoint With {.X = -50, .Y = 10}, New Dpoint With {.X = 0, .Y = 10}}
+        ST.SurfaceR = {New Dpoint With {.X = 0, .Y = 10}, New Dpoint With {.X = 50, .Y = 10}}
+        Dim xi, yi As Double
+        Assert.False(MOD_Stages.Find_Line_StageIntersection(True, 0, 0, 0, ST, xi, yi))
+        Assert.False(MOD_Stages.Find_Line_StageIntersection(False, 0, 0, 0, ST, xi, yi))
+
+        ' Looking right from X 0 at Y 3, the level ground from (2,3) to (10,3) is met at X 2.
+        Dim Xg() As Double = {2, 10, 20}
+        Dim Zg() As Double = {3, 3, 0}
+        Assert.True(MOD_Stages.Find_Line_SurfaceIntersection(0, 3, 0, xi, yi, Xg, Zg, True))
+        Assert.Equal(2.0, xi, 9)
+        Assert.Equal(3.0, yi, 9)
+    End Sub
+End Class
