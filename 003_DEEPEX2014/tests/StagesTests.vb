@@ -26,6 +26,17 @@ Public Class StagesTests
         C.DeactivateToStage(2)
         Assert.False(C.IsActive(0))
         Assert.True(C.IsActive(3))
+
+        ' Inactive from stage 3 only: deactivated up to stage 1 it stays inactive from 3 on, and
+        ' activated from stage 1 it is active at 3.
+        Dim D As New MOD_StageItemActive.ItemActiveStateManager
+        D.SetActiveOnStage(3, False)
+        D.DeactivateToStage(1)
+        Assert.False(D.IsActive(4))
+        Dim E As New MOD_StageItemActive.ItemActiveStateManager
+        E.SetActiveOnStage(3, False)
+        E.ActivateFromStage(1)
+        Assert.True(E.IsActive(3))
     End Sub
 
     <Fact>
