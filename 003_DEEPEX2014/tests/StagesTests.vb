@@ -118,6 +118,21 @@ Public Class StagesTests
     End Sub
 
     <Fact>
+    Public Sub StripStartingInsideTheWallIsCutAtTheWallsBack()
+        ' A strip from the middle of the wall's thickness to 5 past its back keeps only the part
+        ' past the back.
+        Dim start As New FormHandlersTests()
+        Dim P3 = MOD_3D_Project.Project3D
+        Dim DS = P3.DesignSections(0)
+        Dim Xb = DS.Staging(0).MyWall.X + DS.Staging(0).MyWall.W
+        Assert.True(Xb > DS.Staging(0).MyWall.X)
+        Dim S As New MOD_StripSurcharges.Surcharge With {.X1 = (DS.Staging(0).MyWall.X + Xb) / 2, .X2 = Xb + 5}
+        MOD_Stages.Recheck_SurchargeXY(New List(Of MOD_StripSurcharges.Surcharge) From {S}, DS.ProjectInfo, DS.Staging(0).S(0), DS, P3)
+        Assert.Equal(Xb, S.X1, 9)
+        Assert.Equal(Xb + 5, S.X2, 9)
+    End Sub
+
+    <Fact>
     Public Sub CopyingMethodsKeepsTheAnalysisTypeWhenAsked()
         Dim A As New MOD_StageClass.Stage With {.AnalysisType = 1}
         Dim B As New MOD_StageClass.Stage With {.AnalysisType = 0}
