@@ -133,6 +133,22 @@ Public Class StagesTests
     End Sub
 
     <Fact>
+    Public Sub PrescribedLoadAfterOneOfAMissingWallIsPlacedOnItsWall()
+        ' A load of wall 1, which the section lacks, then a load of wall 0 at X 99: the second
+        ' goes to the middle of wall 0.
+        Dim start As New FormHandlersTests()
+        Dim P3 = MOD_3D_Project.Project3D
+        Dim DS = P3.DesignSections(0)
+        Dim n = DS.GetNumberOfStages()
+        MOD_PrescribedConditions.PrescribedLoad.Add_PrescribedLoad(DS.PrescribedLoads, 0, 50.0, 0, -5, 1, 1, 0, n)
+        MOD_PrescribedConditions.PrescribedLoad.Add_PrescribedLoad(DS.PrescribedLoads, 0, 99.0, 0, -5, 0, 1, 0, n)
+        Dim closer = FormHandlersTests.CloseMessageBoxes()
+        MOD_Stages.Recheck_Stages(DS.ProjectInfo, DS, P3)
+        closer.Dispose()
+        Assert.Equal(DS.Staging(0).MyWall.X + DS.Staging(0).MyWall.W / 2.0, DS.PrescribedLoads(1).X, 9)
+    End Sub
+
+    <Fact>
     Public Sub CopyingMethodsKeepsTheAnalysisTypeWhenAsked()
         Dim A As New MOD_StageClass.Stage With {.AnalysisType = 1}
         Dim B As New MOD_StageClass.Stage With {.AnalysisType = 0}
