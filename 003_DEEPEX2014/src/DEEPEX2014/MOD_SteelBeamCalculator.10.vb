@@ -560,7 +560,7 @@ Partial Module MOD_SteelBeamCalculator
                     If Mn > Mp Then
                         Mn = Math.Min(Mn, Mp)
                         StrTemp = "But smaller than Mp, Mn= " & Math.Round(Mn, 3) & "k-in"
-                        MyCalc.Add("<row><c>< x v='" & StrTemp & "'/></c></row>")
+                        MyCalc.Add("<row><c><x v='" & StrTemp & "'/></c></row>")
                     End If
                 End If
             End If
