@@ -199,13 +199,12 @@ Partial Module MOD_SteelBeamCalculator
                     End If
 
                     ' This builds the quantity under the inner root, and the next line wraps it in
-                    ' the outer root. The F4 version further down squares its ratio and leaves out
-                    ' c.
-                    Lr_factor = 1.0 + 6.76 * (CONSTANT_0_7 * MyS.Fy * MyS.Sxx * ho / (MyS.E * MyS.J * c_multp))
+                    ' the outer root. The F4 version further down leaves out c.
+                    Lr_factor = 1.0 + 6.76 * (CONSTANT_0_7 * MyS.Fy * MyS.Sxx * ho / (MyS.E * MyS.J * c_multp)) ^ CONSTANT_2
                     Lr_factor = Math.Sqrt(CONSTANT_1 + Math.Sqrt(Lr_factor))
                     Lr = CONSTANT_1_95 * rts * (MyS.E / (0.7 * MyS.Fy)) * Math.Sqrt(MyS.J * c_multp / (MyS.Sxx * ho)) * Lr_factor
                     Lr = Lr * (1 / 12)        'change from inches to ft
-                    MyCalc.Add("<row><c><x v='L'/><s v='r'/><x v='= 1.95 r'/><s v='ts'/></c><f v='0'><n><x v='E'/><s v='steel'/></n><d><x v='0.7 F'/><s v='y'/></d></f><f v='1'><n><x v='        J c'/></n><d><x v='S'/><s v='xx'/><x v='h'/><s v='o'/></d></f><c><x v='[1+(1+6.76'/></c><f v='0'><n><x v='0.7 F'/><s v='y'/><x v='S'/><s v='xx'/><x v='h'/><s v='o'/></n><d><x v='E'/><s v='steel'/><x v='J c'/></d></f><c><x v=')'/><e v='0.5'/></c><c><x v=']'/><e v='0.5'/></c><c><x v=' = " & Math.Round(Lr, 2) & "ft, Eq. F2-6'/></c></row>")
+                    MyCalc.Add("<row><c><x v='L'/><s v='r'/><x v='= 1.95 r'/><s v='ts'/></c><f v='0'><n><x v='E'/><s v='steel'/></n><d><x v='0.7 F'/><s v='y'/></d></f><f v='1'><n><x v='        J c'/></n><d><x v='S'/><s v='xx'/><x v='h'/><s v='o'/></d></f><c><x v='[1+(1+6.76('/></c><f v='0'><n><x v='0.7 F'/><s v='y'/><x v='S'/><s v='xx'/><x v='h'/><s v='o'/></n><d><x v='E'/><s v='steel'/><x v='J c'/></d></f><c><x v=')'/><e v='2'/></c><c><x v=')'/><e v='0.5'/></c><c><x v=']'/><e v='0.5'/></c><c><x v=' = " & Math.Round(Lr, 2) & "ft, Eq. F2-6'/></c></row>")
 
                     If MyB.Lb > Lp And MyB.Lb <= Lr Then
 
@@ -259,15 +258,14 @@ Partial Module MOD_SteelBeamCalculator
 
                     Select Case flangeslender
                         Case 1
-                            ' This interpolates from Mp at lamda_p to 0.7 Fy Sxx at lamda_r,
-                            ' scaled by Cb.
-                            Mn2 = MyB.Cb * (Mp - (Mp - 0.7 * MyS.Fy * MyS.Sxx) * ((lamda_f - lamda_p) / (lamda_r - lamda_p)))
+                            ' This interpolates from Mp at lamda_p to 0.7 Fy Sxx at lamda_r.
+                            Mn2 = (Mp - (Mp - 0.7 * MyS.Fy * MyS.Sxx) * ((lamda_f - lamda_p) / (lamda_r - lamda_p)))
 
                             ele_name = "Non-compact flange, EQ. F3-1 applies."
                             MyCalc.Add("<row><c><x v='" & ele_name & "'/></c></row>")
 
-                            ele_name = "Mn2=  Cb (Mpx - (Mpx - 0.7 Fy Sxx) " & " (" & GREEK_Lamda & " - " & GREEK_Lamda & "p" & "/(" & GREEK_Lamda & "r - " & GREEK_Lamda & "p)= " & Math.Round(Mn2, 2) & "k-in" & ",  EQ. F3-1"
-                            MyCalc.Add("<row><c><x v='M'/><s v='n2'/><x v='= Cb [M'/><s v='p'/><x v=' - (M'/><s v='p'/><x v=' - 0.7 F'/><s v='y'/><x v='S'/><s v='xx'/><x v=')'/></c><f v='0'><n><x v='" & GREEK_Lamda & "'/><x v=' - " & GREEK_Lamda & "'/><s v='p'/></n><d><x v='" & GREEK_Lamda & "'/><s v='r'/><x v='- " & GREEK_Lamda & "'/><s v='p'/></d></f><c><x v=']= " & Math.Round(Mn2, 2) & "k-in, Eq. F3-1" & "'/></c></row>")
+                            ele_name = "Mn2=  Mpx - (Mpx - 0.7 Fy Sxx) " & " (" & GREEK_Lamda & " - " & GREEK_Lamda & "p" & "/(" & GREEK_Lamda & "r - " & GREEK_Lamda & "p)= " & Math.Round(Mn2, 2) & "k-in" & ",  EQ. F3-1"
+                            MyCalc.Add("<row><c><x v='M'/><s v='n2'/><x v='= [M'/><s v='p'/><x v=' - (M'/><s v='p'/><x v=' - 0.7 F'/><s v='y'/><x v='S'/><s v='xx'/><x v=')'/></c><f v='0'><n><x v='" & GREEK_Lamda & "'/><x v=' - " & GREEK_Lamda & "'/><s v='p'/></n><d><x v='" & GREEK_Lamda & "'/><s v='r'/><x v='- " & GREEK_Lamda & "'/><s v='p'/></d></f><c><x v=']= " & Math.Round(Mn2, 2) & "k-in, Eq. F3-1" & "'/></c></row>")
 
                             MyEQ = "LRFD 13th: F3-1"
 
@@ -701,10 +699,10 @@ Partial Module MOD_SteelBeamCalculator
                         ' than the flange.
                         Dim be As Double = 1.92 * MyS.tf * Math.Sqrt(MyS.E / MyS.Fy) * (1.0 - 0.38 / b_tf * Math.Sqrt(MyS.E / MyS.Fy))
                         be = Math.Min(be, b_flat)
-                        ' I_removed is the inertia of two strips, each be wide and tf thick,
+                        ' I_removed is the inertia of two strips, each b_flat - be wide and tf thick,
                         ' centred 0.5(D - tf) from the axis. Se divides the reduced Ixx by half
                         ' the depth, and the result is capped at Myx.
-                        Dim I_removed As Double = CONSTANT_2 * (be * MyS.tf ^ 3 / CONSTANT_12_00 + be * MyS.tf * (CONSTANT_0_5 * MyS.D - CONSTANT_0_5 * MyS.tf) ^ 2)
+                        Dim I_removed As Double = CONSTANT_2 * ((b_flat - be) * MyS.tf ^ 3 / CONSTANT_12_00 + (b_flat - be) * MyS.tf * (CONSTANT_0_5 * MyS.D - CONSTANT_0_5 * MyS.tf) ^ 2)
                         Se = (MyS.Ixx - I_removed) / (CONSTANT_0_5 * MyS.D)
                         Mn2 = MyS.Fy * Se
                         Mn2 = Math.Min(Mn2, Myx)
