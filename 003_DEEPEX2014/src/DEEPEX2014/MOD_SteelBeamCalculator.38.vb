@@ -164,7 +164,7 @@ Partial Module MOD_SteelBeamCalculator
                     End If
                     ' Here JC holds the inner term of Eq. F2-6; the same variable later holds kc
                     ' in the flange checks.
-                    JC = 1 + 6.76 * (0.7 * MyS.Fy * MyS.Sxx * ho / (MyS.E * MyS.J * c))
+                    JC = 1 + 6.76 * (0.7 * MyS.Fy * MyS.Sxx * ho / (MyS.E * MyS.J * c)) ^ 2
                     JC = Math.Sqrt(1 + Math.Sqrt(JC))
                     ' Double division does not throw. A J, c, Sxx or ho of zero makes JC or Lr
                     ' Infinity or NaN, and a NaN Lr fails both Lb comparisons below, so Mn keeps
@@ -173,7 +173,7 @@ Partial Module MOD_SteelBeamCalculator
                     ' rts is in inches, so Lr comes out in inches and is converted to feet to
                     ' compare with Lb.
                     LRD = LRD * (1 / 12)
-                    MyCalc.Add("<row><c><x v='L'/><s v='r'/><x v='= 1.95 r'/><s v='ts'/></c><f v='0'><n><x v='E'/><s v='steel'/></n><d><x v='0.7 F'/><s v='y'/></d></f><f v='1'><n><x v='        J c'/></n><d><x v='S'/><s v='xx'/><x v='h'/><s v='o'/></d></f><c><x v='[1+(1+6.76'/></c><f v='0'><n><x v='0.7 F'/><s v='y'/><x v='S'/><s v='xx'/><x v='h'/><s v='o'/></n><d><x v='E'/><s v='steel'/><x v='J c'/></d></f><c><x v=')'/><e v='0.5'/></c><c><x v=']'/><e v='0.5'/></c><c><x v=' = " & Math.Round(LRD, 2) & "ft, Eq. F2-6'/></c></row>")
+                    MyCalc.Add("<row><c><x v='L'/><s v='r'/><x v='= 1.95 r'/><s v='ts'/></c><f v='0'><n><x v='E'/><s v='steel'/></n><d><x v='0.7 F'/><s v='y'/></d></f><f v='1'><n><x v='        J c'/></n><d><x v='S'/><s v='xx'/><x v='h'/><s v='o'/></d></f><c><x v='[1+(1+6.76('/></c><f v='0'><n><x v='0.7 F'/><s v='y'/><x v='S'/><s v='xx'/><x v='h'/><s v='o'/></n><d><x v='E'/><s v='steel'/><x v='J c'/></d></f><c><x v=')'/><e v='2'/></c><c><x v=')'/><e v='0.5'/></c><c><x v=']'/><e v='0.5'/></c><c><x v=' = " & Math.Round(LRD, 2) & "ft, Eq. F2-6'/></c></row>")
 
                     If MyB.Lb > LPD And MyB.Lb <= LRD Then
                         Line = "Lb is greater than Lp and smaller than Lr, Eq. F2-2 applies."
@@ -216,15 +216,15 @@ Partial Module MOD_SteelBeamCalculator
 
                     Select Case Flange_Check
                         Case 1
-                            ' Mn2 runs linearly from Mp at λp to 0.7 Fy Sxx at λr, times Cb.
+                            ' Mn2 runs linearly from Mp at λp to 0.7 Fy Sxx at λr.
                             ' Example: Mp = 5000 k-in, 0.7 Fy Sxx = 3150 k-in, λ = 10, λp = 9.15
                             ' and λr = 24.08 give 0.85 / 14.93 = 0.057, so Mn2 = 5000 - 1850 x
-                            ' 0.057 = 4895 k-in for Cb = 1.
-                            Mr = MyB.Cb * (MpX - (MpX - 0.7 * MyS.Fy * MyS.Sxx) * ((Flange_Slenderness - Limit_BF) / (LamdaR - Limit_BF)))
+                            ' 0.057 = 4895 k-in.
+                            Mr = (MpX - (MpX - 0.7 * MyS.Fy * MyS.Sxx) * ((Flange_Slenderness - Limit_BF) / (LamdaR - Limit_BF)))
                             Line = "Non-compact flange, EQ. F3-1 applies."
                             MyCalc.Add("<row><c><x v='" & Line & "'/></c></row>")
-                            Line = "Mn2=  Cb (Mpx - (Mpx - 0.7 Fy Sxx)  (" & Mod_Math.GREEK_Lamda & " - " & Mod_Math.GREEK_Lamda & "p/(" & Mod_Math.GREEK_Lamda & "r - " & Mod_Math.GREEK_Lamda & "p)= " & Math.Round(Mr, 2) & "k-in,  EQ. F3-1"
-                            MyCalc.Add("<row><c><x v='M'/><s v='n2'/><x v='= Cb [M'/><s v='p'/><x v=' - (M'/><s v='p'/><x v=' - 0.7 F'/><s v='y'/><x v='S'/><s v='xx'/><x v=')'/></c><f v='0'><n><x v='" & Mod_Math.GREEK_Lamda & "'/><x v=' - " & Mod_Math.GREEK_Lamda & "'/><s v='p'/></n><d><x v='" & Mod_Math.GREEK_Lamda & "'/><s v='r'/><x v='- " & Mod_Math.GREEK_Lamda & "'/><s v='p'/></d></f><c><x v=']= " & Math.Round(Mr, 2) & "k-in, Eq. F3-1'/></c></row>")
+                            Line = "Mn2=  Mpx - (Mpx - 0.7 Fy Sxx)  (" & Mod_Math.GREEK_Lamda & " - " & Mod_Math.GREEK_Lamda & "p/(" & Mod_Math.GREEK_Lamda & "r - " & Mod_Math.GREEK_Lamda & "p)= " & Math.Round(Mr, 2) & "k-in,  EQ. F3-1"
+                            MyCalc.Add("<row><c><x v='M'/><s v='n2'/><x v='= [M'/><s v='p'/><x v=' - (M'/><s v='p'/><x v=' - 0.7 F'/><s v='y'/><x v='S'/><s v='xx'/><x v=')'/></c><f v='0'><n><x v='" & Mod_Math.GREEK_Lamda & "'/><x v=' - " & Mod_Math.GREEK_Lamda & "'/><s v='p'/></n><d><x v='" & Mod_Math.GREEK_Lamda & "'/><s v='r'/><x v='- " & Mod_Math.GREEK_Lamda & "'/><s v='p'/></d></f><c><x v=']= " & Math.Round(Mr, 2) & "k-in, Eq. F3-1'/></c></row>")
                             MyEQ = "AISC 360-16: F3-1"
                         Case 2
                             Line = "Flange is slender, EQ. F3-2 applies."
@@ -331,7 +331,7 @@ Partial Module MOD_SteelBeamCalculator
                         MyCalc.Add("<row><c><x v='" & Line & "'/></c></row>")
                         Mr = MyB.Cb * ((Rpc * MyX) - (Rpc * MyX - FL * MyS.Sxx) * (MyB.Lb - LPD) / (LRD - LPD))
                         Line = "Mn2= Cb (Rpc x Myc - (Rpc x Myc - FL x Sxx) x (Lb - Lp)/(Lr - Lp))= " & Math.Round(Mr, 2) & "ksi, Eq. F4-2"
-                        MyCalc.Add("<row><c><x v='M'/><s v='n2'/><x v='= Cb [R'/><s v='pc'/><x v='M'/><s v='yc'/><x v=' - (R'/><s v='pc'/><x v=' M'/><s v='yc'/><x v=' - F'/><s v='L'/><x v='S'/><s v='xx'/><x v=')'/></c><f v='0'><n><x v='L'/><s v='b'/><x v=' - L'/><s v='p'/></n><d><x v='L'/><s v='r'/><x v='- L'/><s v='p'/></d></f><c><x v=']= " & Math.Round(MuX_AISC_360_16, 2) & "k-in, Eq. F4-2'/></c></row>")
+                        MyCalc.Add("<row><c><x v='M'/><s v='n2'/><x v='= Cb [R'/><s v='pc'/><x v='M'/><s v='yc'/><x v=' - (R'/><s v='pc'/><x v=' M'/><s v='yc'/><x v=' - F'/><s v='L'/><x v='S'/><s v='xx'/><x v=')'/></c><f v='0'><n><x v='L'/><s v='b'/><x v=' - L'/><s v='p'/></n><d><x v='L'/><s v='r'/><x v='- L'/><s v='p'/></d></f><c><x v=']= " & Math.Round(Mr, 2) & "k-in, Eq. F4-2'/></c></row>")
 
                         ' The label is set before the Min, so it changes only when Mn2 governs.
                         If Mr < MuX_AISC_360_16 Then MyEQ = "AISC 360-16: EQ. F4-2"
@@ -363,7 +363,7 @@ Partial Module MOD_SteelBeamCalculator
                     If Flange_Check = 1 Then
                         Line = "Flange is non-compact, examine equation F4-13"
                         MyCalc.Add("<row><c><x v='" & Line & "'/></c></row>")
-                        Rt = Rpc * MyX - (Rpc * MyX - FL * MyS.Sxx) * (Web_Slenderness - Limit_BF) / (LamdaR - Limit_BF)
+                        Rt = Rpc * MyX - (Rpc * MyX - FL * MyS.Sxx) * (Lamda - Limit_BF) / (LamdaR - Limit_BF)
 
                         MyCalc.Add("<row><c><x v='M'/><s v='n3'/><x v='= R'/><s v='pc'/><x v='M'/><s v='yc'/><x v=' - (R'/><s v='pc'/><x v=' M'/><s v='yc'/><x v=' - F'/><s v='L'/><x v='S'/><s v='xx'/><x v=')'/></c><f v='0'><n><x v='" & Mod_Math.GREEK_Lamda & "'/><x v=' - " & Mod_Math.GREEK_Lamda & "'/><s v='p'/></n><d><x v='" & Mod_Math.GREEK_Lamda & "'/><s v='r'/><x v='- " & Mod_Math.GREEK_Lamda & "'/><s v='p'/></d></f><c><x v='= " & Math.Round(Rt, 2) & "k-in, Eq. F4-12'/></c></row>")
                         If Rt < MuX_AISC_360_16 Then MyEQ = "AISC 360-16: EQ. F4-13"
@@ -383,7 +383,7 @@ Partial Module MOD_SteelBeamCalculator
                         Line = "Kc = " & Math.Round(Ar, 3)
                         MyCalc.Add("<row><c><x v='" & Line & "'/></c></row>")
 
-                        Rt = 0.9 * MyS.E * MyS.Sxx * Ar / Web_Slenderness ^ 2
+                        Rt = 0.9 * MyS.E * MyS.Sxx * Ar / Lamda ^ 2
                         Line = "Mn3= 0.9 E Sxx Kc/" & Mod_Math.GREEK_Lamda & "^2= " & Math.Round(Rt, 2) & "k-in, Eq. F4-13"
                         MyCalc.Add("<row><c><x v='" & Line & "'/></c></row>")
                         If Rt < MuX_AISC_360_16 Then MyEQ = "AISC 360-16: EQ. F4-14"
@@ -654,10 +654,10 @@ Partial Module MOD_SteelBeamCalculator
                         ' - 0.38 x 24.08 / 40) = 46.2 x 0.771 = 35.6 tf.
                         B_Dimension = Math.Min(B_Dimension, bF)
                         ' dF74 is the second moment of area of two flange strips of width
-                        ' B_Dimension and thickness tf about mid-depth. Each strip counts b
+                        ' bF - B_Dimension and thickness tf about mid-depth. Each strip counts b
                         ' tf^3/12 plus b tf (D/2 - tf/2)^2.
-                        dF74 = 2 * (B_Dimension * MyS.tf ^ 3 / 12 _
-                + B_Dimension * MyS.tf * (0.5 * MyS.D - 0.5 * MyS.tf) ^ 2)
+                        dF74 = 2 * ((bF - B_Dimension) * MyS.tf ^ 3 / 12 _
+                + (bF - B_Dimension) * MyS.tf * (0.5 * MyS.D - 0.5 * MyS.tf) ^ 2)
                         ' Dividing by D/2 turns the inertia into a section modulus in in^3. Fy
                         ' times it gives a moment that is then capped at My.
                         A74 = (MyS.Ixx - dF74) / (0.5 * MyS.D)
