@@ -170,7 +170,7 @@ Partial Module MOD_SteelBeamCalculator
 
 
                     Dim Lamda_Parameter As Double
-                    Lamda_Parameter = 1 + 6.76 * (0.7 * MyS.Fy * MyS.Sxx * ho / (MyS.E * MyS.J * Co))
+                    Lamda_Parameter = 1 + 6.76 * (0.7 * MyS.Fy * MyS.Sxx * ho / (MyS.E * MyS.J * Co)) ^ 2
                     Lamda_Parameter = Math.Sqrt(1 + Math.Sqrt(Lamda_Parameter))
 
                     'calculate Lp and Lr values for Lateral Torsional Buckling check 
@@ -180,9 +180,9 @@ Partial Module MOD_SteelBeamCalculator
                     MyXML.MyRow.Add("<row><c><x v='L'/><s v='r'/><x v='= 1.95 r'/><s v='ts'/></c>" _
                                     & "<f v='0'><n><x v='E'/><s v='steel'/></n><d><x v='0.7 F'/><s v='y'/></d></f>" _
                                     & "<f v='1'><n><x v='        J c'/></n><d><x v='S'/><s v='xx'/><x v='h'/><s v='o'/></d></f>" _
-                                    & "<c><x v='[1+(1+6.76'/></c>" _
+                                    & "<c><x v='[1+(1+6.76('/></c>" _
                                     & "<f v='0'><n><x v='0.7 F'/><s v='y'/><x v='S'/><s v='xx'/><x v='h'/><s v='o'/></n><d><x v='E'/><s v='steel'/><x v='J c'/></d></f>" _
-                                    & "<c><x v=')'/><e v='0.5'/></c><c><x v=']'/><e v='0.5'/></c>" _
+                                    & "<c><x v=')'/><e v='2'/></c><c><x v=')'/><e v='0.5'/></c><c><x v=']'/><e v='0.5'/></c>" _
                                     & "<c><x v=' = " & Math.Round(Lr, 2) & "ft, Eq. F2-6'/></c></row>")
 
                     If MyB.Lb > Lp And MyB.Lb <= Lr Then
@@ -234,11 +234,11 @@ Partial Module MOD_SteelBeamCalculator
                         Case 1
                             ' The interpolation uses the flange limits left in Limit_Flange and
                             ' Limit_Web by the classification above.
-                            Mn2 = MyB.Cb * (Phi1 - (Phi1 - 0.7 * MyS.Fy * MyS.Sxx) * ((Lamda_Flange - Limit_Flange) / (Limit_Web - Limit_Flange))) 'EQ. F3-1
+                            Mn2 = (Phi1 - (Phi1 - 0.7 * MyS.Fy * MyS.Sxx) * ((Lamda_Flange - Limit_Flange) / (Limit_Web - Limit_Flange))) 'EQ. F3-1
                             MyMessage = "Non-compact flange, EQ. F3-1 applies."
                             MyXML.MyRow.Add("<row><c><x v='" & MyMessage & "'/></c></row>")
-                            MyMessage = "Mn2=  Cb (Mpx - (Mpx - 0.7 Fy Sxx)  (" & GREEK_Lamda & " - " & GREEK_Lamda & "pf/(" & GREEK_Lamda & "rf - " & GREEK_Lamda & "pf)= " & Math.Round(Mn2, 2) & "k-in,  EQ. F3-1"
-                            MyXML.MyRow.Add("<row><c><x v='M'/><s v='n2'/><x v='= Cb [M'/><s v='p'/><x v=' - (M'/><s v='p'/><x v=' - 0.7 F'/><s v='y'/><x v='S'/><s v='xx'/><x v=')'/>" _
+                            MyMessage = "Mn2=  Mpx - (Mpx - 0.7 Fy Sxx)  (" & GREEK_Lamda & " - " & GREEK_Lamda & "pf/(" & GREEK_Lamda & "rf - " & GREEK_Lamda & "pf)= " & Math.Round(Mn2, 2) & "k-in,  EQ. F3-1"
+                            MyXML.MyRow.Add("<row><c><x v='M'/><s v='n2'/><x v='= [M'/><s v='p'/><x v=' - (M'/><s v='p'/><x v=' - 0.7 F'/><s v='y'/><x v='S'/><s v='xx'/><x v=')'/>" _
                                             & "</c><f v='0'><n><x v='" & GREEK_Lamda & "'/><x v=' - " & GREEK_Lamda & "'/><s v='pf'/></n><d><x v='" & GREEK_Lamda & "'/><s v='rf'/><x v='- " & GREEK_Lamda & "'/><s v='pf'/></d></f>" _
                                             & "<c><x v=']= " & Math.Round(Mn2, 2) & "k-in, Eq. F3-1'/></c></row>")
                             MyEQ = "AISC 360-22: F3-1"
@@ -362,7 +362,7 @@ Partial Module MOD_SteelBeamCalculator
                         MyMessage = "Mn2= Cb (Rpc x Myc - (Rpc x Myc - FL x Sxx) x (Lb - Lp)/(Lr - Lp))= " & Math.Round(Mn2, 2) & "ksi, Eq. F4-2"
                         MyXML.MyRow.Add("<row><c><x v='M'/><s v='n2'/><x v='= Cb [R'/><s v='pc'/><x v='M'/><s v='yc'/><x v=' - (R'/><s v='pc'/><x v=' M'/><s v='yc'/><x v=' - F'/><s v='L'/><x v='S'/><s v='xx'/><x v=')'/></c>" _
                                         & "<f v='0'><n><x v='L'/><s v='b'/><x v=' - L'/><s v='p'/></n><d><x v='L'/><s v='r'/><x v='- L'/><s v='p'/></d></f>" _
-                                        & "<c><x v=']= " & Math.Round(Mnx, 2) & "k-in, Eq. F4-2'/></c></row>")
+                                        & "<c><x v=']= " & Math.Round(Mn2, 2) & "k-in, Eq. F4-2'/></c></row>")
                         ' MyEQ changes only when this limit state lowers Mnx, so the text always
                         ' names the governing check.
                         If Mn2 < Mnx Then MyEQ = "AISC 360-22: EQ. F4-2"
@@ -401,7 +401,7 @@ Partial Module MOD_SteelBeamCalculator
                     If FlangeType = 1 Then
                         MyMessage = "Flange is non-compact, examine equation F4-13"
                         MyXML.MyRow.Add("<row><c><x v='" & MyMessage & "'/></c></row>")
-                        Mn3 = Rpc * Phi1a - (Rpc * Phi1a - FL * MyS.Sxx) * (Lamda_Web - Limit_Flange) / (Limit_Web - Limit_Flange) 'EQ. F4-13'
+                        Mn3 = Rpc * Phi1a - (Rpc * Phi1a - FL * MyS.Sxx) * (Lamda_Flange - Limit_Flange) / (Limit_Web - Limit_Flange) 'EQ. F4-13'
                         MyXML.MyRow.Add("<row><c><x v='M'/><s v='n3'/><x v='= R'/><s v='pc'/><x v='M'/><s v='yc'/><x v=' - (R'/><s v='pc'/><x v=' M'/><s v='yc'/><x v=' - F'/><s v='L'/><x v='S'/><s v='xx'/><x v=')'/></c>" _
                                         & "<f v='0'><n><x v='" & GREEK_Lamda & "'/><x v=' - " & GREEK_Lamda & "'/><s v='p'/></n><d><x v='" & GREEK_Lamda & "'/><s v='r'/><x v='- " & GREEK_Lamda & "'/><s v='p'/></d></f>" _
                                         & "<c><x v='= " & Math.Round(Mn3, 2) & "k-in, Eq. F4-12'/></c></row>")
@@ -421,7 +421,7 @@ Partial Module MOD_SteelBeamCalculator
                         Kc_F4 = Math.Min(Kc_F4, 0.76)
                         MyMessage = "Kc = " & Math.Round(Kc_F4, 3)
                         MyXML.MyRow.Add("<row><c><x v='" & MyMessage & "'/></c></row>")
-                        Mn3 = 0.9 * MyS.E * MyS.Sxx * Kc_F4 / (Lamda_Web ^ 2) 'EQ. F4-14
+                        Mn3 = 0.9 * MyS.E * MyS.Sxx * Kc_F4 / (Lamda_Flange ^ 2) 'EQ. F4-14
                         MyMessage = "Mn3= 0.9 E Sxx Kc/" & GREEK_Lamda & "^2= " & Math.Round(Mn3, 2) & "k-in, Eq. F4-13"
                         MyXML.MyRow.Add("<row><c><x v='" & MyMessage & "'/></c></row>")
                         If Mn3 < Mnx Then MyEQ = "AISC 360-22: EQ. F4-14"
@@ -637,7 +637,7 @@ Partial Module MOD_SteelBeamCalculator
                     If Mnx > Phi1 Then
                         Mnx = Math.Min(Mnx, Phi1)
                         MyMessage = "But smaller than Mp, Mn= " & Math.Round(Mnx, 3) & "k-in"
-                        MyXML.MyRow.Add("<row><c>< x v='" & MyMessage & "'/></c></row>")
+                        MyXML.MyRow.Add("<row><c><x v='" & MyMessage & "'/></c></row>")
                     End If
                 End If
             End If
