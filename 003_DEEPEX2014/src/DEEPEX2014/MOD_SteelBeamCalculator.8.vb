@@ -58,7 +58,7 @@ Partial Module MOD_SteelBeamCalculator
                 MyCalc.Add("<row><c><x v='F'/><s v='L'/><x v='= F'/><s v='y'/><x v='- F'/><s v='yr'/></c><c><x v='= " & Math.Round(FL, 2) & "ksi'/></c></row>")
 
                 ' FLANGE COMPACTNESS CHECK 
-                hf = MyS.bf / MyS.tf
+                hf = MyS.bf / (2 * MyS.tf)
                 ' Limits are built from E/Fy. With E = 29000 and Fy = 50, hc = 0.38*sqrt(580) =
                 ' 9.15. With FL = 40, hp = sqrt(725) = 26.9.
                 hc = 0.38 * (MyS.E / MyS.Fy) ^ 0.5      ' SPRERICA PAGE 16.1-73 TABLE B5.1 HF FOR FLEXURE, LOWER HC LIMIT FOR FLEXURE
@@ -167,9 +167,9 @@ Partial Module MOD_SteelBeamCalculator
 
             ' HOLLOW RECTANGULAR OR SQUARE HSS TUBES  *************************************************
             If MyS.Type = enumSecType.STEEL_HSS Then
-                ' HSS capacity starts from Fy*Zxx, and Mp keeps that starting value. Both checks
+                ' HSS capacity starts from Fy*Zyy, and Mp keeps that starting value. Both checks
                 ' below only reduce MnPrime from it.
-                MnPrime = MyS.Fy * MyS.Zxx
+                MnPrime = MyS.Fy * MyS.Zyy
                 Mp = MnPrime
                 MyEQ = "LRFD 13th: EQ. F7-1"
                 ' COMPACT SECTION
@@ -189,7 +189,7 @@ Partial Module MOD_SteelBeamCalculator
                 Dim FY_LB As Double = MyS.Fy * MyS.Syy
                 'Yielding Moment Capacity vs. Flange Local Buckling
                 Select Case HSS_Mode
-                    ' Compact flange: MnPrime stays at Fy*Zxx.
+                    ' Compact flange: MnPrime stays at Fy*Zyy.
                     Case 0
                         ' SPRERICA SECTION
                     Case 1
@@ -207,7 +207,7 @@ Partial Module MOD_SteelBeamCalculator
                         ' it can never exceed the real wall.
                         Dim hw As Double = 1.92 * MyS.tw * Math.Sqrt(MyS.E / MyS.Fy) * (1 - 0.38 / hf * Math.Sqrt(MyS.E / MyS.Fy))
                         hw = Math.Min(hw, hp)
-                        Dim Ilb As Double = 2 * (hw * MyS.tw ^ 3 / 12 + hw * MyS.tw * (0.5 * MyS.D - 0.5 * MyS.tw) ^ 2)
+                        Dim Ilb As Double = 2 * ((hp - hw) * MyS.tw ^ 3 / 12 + (hp - hw) * MyS.tw * (0.5 * MyS.D - 0.5 * MyS.tw) ^ 2)
                         ' Dividing a moment of inertia by the half depth D/2 makes b a section
                         ' modulus in in^3, so Fy*b is a moment in k-in.
                         b = (MyS.Iyy - Ilb) / (0.5 * MyS.D)
