@@ -69,7 +69,8 @@ Namespace DEEPEX2014
                     MyCalc.Add("<row><c><x v='Residual stress F'/><s v='yr'/><x v='= '/></c><c><x v='" & Math.Round(Myr, 2) & "ksi'/></c></row>")
                     MyCalc.Add("<row><c><x v='F'/><s v='L'/><x v='= F'/><s v='y'/><x v='- F'/><s v='yr'/></c><c><x v='= " & Math.Round(FL, 2) & "ksi'/></c></row>")
                     ' Yielding Moment    VS:  Flange Local Buckling Moment (Eq. F6-2, F6-3)
-                    Lambda = MyS.bf / MyS.tf
+                    Lambda = MyS.bf / (2 * MyS.tf)
+                    If MyS.Type = 3 Then Lambda = MyS.bf / MyS.tf
                     ' For E = 29000 ksi and Fy = 50 ksi, sqrt(E/Fy) = 24.08, so Lambda_p = 9.15.
                     ' With FL = 40 ksi, Lambda_r = sqrt(725) = 26.93.
                     Lambda_p = 0.38 * (MyS.E / MyS.Fy) ^ 0.5
