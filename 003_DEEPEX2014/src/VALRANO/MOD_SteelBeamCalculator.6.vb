@@ -54,7 +54,8 @@ Partial Module MOD_SteelBeamCalculator
 
                 MyXML.MyRow.Add("<row><c><x v='F'/><s v='L'/><x v='= F'/><s v='y'/><x v='- F'/><s v='yr'/></c><c><x v='= " & Math.Round(FL, 2) & "ksi'/></c></row>")
 
-                RTflange = MyS.bf / MyS.tf
+                RTflange = MyS.bf / (2 * MyS.tf)
+                If MyS.Type = 3 Then RTflange = MyS.bf / MyS.tf
 
                 ' Flange lambda-p is 0.38 sqrt(E/Fy), and RTWeb holds the flange lambda-r from
                 ' sqrt(E/FL). With E = 29000, Fy = 50 and FL = 40 these are about 9.15 and 26.93.
