@@ -150,7 +150,7 @@ Partial Module MOD_SteelBeamCalculator
       Else
         MyB.Fa = Fu_Tens_AISC_360_10(MyS, MyXML.MyRow, MyC)
         MyB.Pa = MyB.Fa * MyS.A
-        MyEQ = MyEQ & "All. Tension Cap f Pn= " & Round(MyB.Pa, 2) & " k"
+        MyEQ = MyEQ & "All. Tension Cap f Pn= " & Round(MyB.Pa, 2) & " k" & vbCrLf
 
       End If
 
