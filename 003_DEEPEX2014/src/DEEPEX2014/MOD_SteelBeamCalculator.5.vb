@@ -634,7 +634,7 @@ Partial Module MOD_SteelBeamCalculator
                 'limit state in tension
                 MyB.Fa = Fu_Tens_LRFD_13(MyS, MyCalc)
                 MyB.Pa = MyB.Fa * MyS.A
-                txt = txt & "All. Tension Cap f Pn= " & Math.Round(MyB.Pa, 2) & " k"
+                txt = txt & "All. Tension Cap f Pn= " & Math.Round(MyB.Pa, 2) & " k" & vbCrLf
             End If
 
 
