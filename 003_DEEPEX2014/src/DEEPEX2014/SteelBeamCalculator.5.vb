@@ -153,7 +153,7 @@ Partial Module MOD_SteelBeamCalculator
                 strResult &= "Nominal Compression Cap. Pn= " & Math.Round(MyB.Pa, 2) & " k, Eq. " & C9322 & vbNewLine
                 MyXML.Add_TwoParameterMultiply("P", "r", GREEK_PHI, "c", "P", "n", Math.Round(MyB.Pa, 3), "kips", Fak, Math.Round(PnOverOm, 3) & "k")
             Else
-                strResult &= "All. Tension Cap f Pn= " & Math.Round(MyB.Pa, 2) & " k"
+                strResult &= "All. Tension Cap f Pn= " & Math.Round(MyB.Pa, 2) & " k" & vbNewLine
             End If
             '*******************************************************************
             '********************** ALLOWABLE MOMENT DEFINITION ****************
