@@ -178,8 +178,8 @@ Partial Module MOD_SteelBeamCalculator
             Sigma_MAX = Math.Max(Math.Max(Math.Max(Sigma_TL, Sigma_TR), Math.Max(Sigma_BL, Sigma_BR)), 0)
             Sigma_MIN = Math.Min(Math.Min(Math.Min(Sigma_TL, Sigma_TR), Math.Min(Sigma_BL, Sigma_BR)), 0)
 
-            ' The 0.5 switch picks which pair of formulas gives the Class 1 and 2 limits. Both
-            ' pairs divide by (13 alpha - 1).
+            ' The 0.5 switch picks which pair of formulas gives the Class 1 and 2 limits. The
+            ' first pair divides by (13 alpha - 1) and the second by alpha.
             If NormalZ > 0.5 Then
                 MyCalc.Add_SimpleText(GREEK_ALPHA & " greater than 0.5 thus classification limits:")
                 WebClassLimit1 = 396 * Epsilon / (13 * NormalZ - 1)                          ' NonLinear webs
@@ -196,13 +196,13 @@ Partial Module MOD_SteelBeamCalculator
                     Math.Round(456 * Epsilon, 4), 0, 0, Math.Round(13 * NormalZ, 4), 0, -1)
             Else
                 MyCalc.Add_SimpleText(GREEK_ALPHA & " 0.5 or smaller thus classification limits:")
-                WebClassLimit1 = 36 * Epsilon / (13 * NormalZ - 1)                  ' NonLinear webs
-                WebClassLimit2 = 41.5 * Epsilon / (13 * NormalZ - 1)
-                MyCalc.Add_FractionOneByTwoExtended("Limit Class 1: LIM", "1", "36 " & GREEK_Epsilon, "", "", "13 " & GREEK_ALPHA, "", "", "-1", "", "", CStr(Math.Round(WebClassLimit1, 3)),
+                WebClassLimit1 = 36 * Epsilon / NormalZ                  ' NonLinear webs
+                WebClassLimit2 = 41.5 * Epsilon / NormalZ
+                MyCalc.Add_TwoParameterFractionExtended("Limit Class 1: LIM", "1", "36 " & GREEK_Epsilon, "", "", GREEK_ALPHA, "", "", CStr(Math.Round(WebClassLimit1, 3)),
                                                     ", Class 1 webs bending/compression",
-                                                    Math.Round(36 * Epsilon, 4), 0, 0, Math.Round(13 * NormalZ, 4), 0, -1)
-                MyCalc.Add_FractionOneByTwoExtended("Limit Class 2: LIM", "2", "41.5 " & GREEK_Epsilon, "", "", "13 " & GREEK_ALPHA, "", "", "-1", "", "", CStr(Math.Round(WebClassLimit2, 3)),
-                                                    ", Class 2 webs bending/compression", Math.Round(41.5 * Epsilon, 4), 0, 0, Math.Round(13 * NormalZ, 4), 0, -1)
+                                                    Math.Round(36 * Epsilon, 4), 0, 0, Math.Round(NormalZ, 4))
+                MyCalc.Add_TwoParameterFractionExtended("Limit Class 2: LIM", "2", "41.5 " & GREEK_Epsilon, "", "", GREEK_ALPHA, "", "", CStr(Math.Round(WebClassLimit2, 3)),
+                                                    ", Class 2 webs bending/compression", Math.Round(41.5 * Epsilon, 4), 0, 0, Math.Round(NormalZ, 4))
             End If
             ' Psi is the extreme tensile stress over the reduced yield. Because Sigma_MIN is never
             ' positive, Psi is zero or negative. Example: Sigma_MIN -100 with FyReduced 250 gives
@@ -213,16 +213,16 @@ Partial Module MOD_SteelBeamCalculator
                                                   CStr(Math.Round(Psy, 3)), " ",
                                                   Math.Round(Sigma_MIN, 3), 0, 0, Math.Round(FyReduced, 3))
 
-                ' This test chooses between the two Class 3 formulas. Example with Psi -0.4: the
-                ' first gives 42ε/0.538, about 78.1ε, and the second gives 62ε·1.4·0.632, about
-                ' 54.9ε.
-                If (Sigma_MAX < FyReduced) Or (Sigma_MIN < -FyReduced) Then
+                ' This test chooses between the two Class 3 formulas: Psi above -1 takes the first,
+                ' -1 or below the second. Example with Psi -0.4: the first gives 42ε/0.538, about
+                ' 78.1ε.
+                If Sigma_MIN > -FyReduced Then
                     WebClassLimit3 = 42 * Epsilon / (0.67 + 0.33 * Psy)
                     .Add_TwoParameterFraction("Limit Class 3: LIM", "3", "42 " & GREEK_Epsilon, "", "0.67 + 0.33 " & GREEK_PSI, "",
                                               CStr(Math.Round(WebClassLimit3, 3)),
                                               ", Class 3 webs/bending compression")
                 Else
-                    ' Abs keeps the root defined, since Psi is zero or negative here.
+                    ' Abs keeps the root defined, since Psi is -1 or below here.
                     WebClassLimit3 = 62 * Epsilon * (1 - Psy) * Math.Sqrt(Math.Abs(Psy))
                     .Add_ParameterMultiplyParenthesesTwoParametersTimesLastParameterPower(
                         "Limit Class 3: LIM", "3", "62 " & GREEK_Epsilon, "", "1", "", GREEK_PSI, "", "|" & GREEK_PSI & "|", "",
