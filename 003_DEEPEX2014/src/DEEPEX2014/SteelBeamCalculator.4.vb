@@ -34,6 +34,7 @@ Partial Module MOD_SteelBeamCalculator
                     ' With n = 0.5, Alfa = 1.66 / (1 - 0.2825) = 2.314. The cap at 6 takes over as
                     ' the denominator nears zero, close to n = 0.94.
                     Alfa = 1.66 / (1.0 - 1.13 * rho ^ 2)
+                    If Alfa < 0 Then Alfa = 6
                     Alfa = Math.Min(Alfa, 6)
                     Beta = Alfa
                     MyCalc.Add_SimpleText("HS type sections, from Table 17:")
@@ -93,14 +94,14 @@ Partial Module MOD_SteelBeamCalculator
 
             MyCalc.Add_GenericEquations("Biaxial bending stress check RAT", "bx", MySUM, Math.Round(RAT_Unity, 3), " section 9.3.1.1")
             'Weak Axis check
-            MYdes = MnyRd * (1.0 - (Math.Abs(MzEd) / MnZRD) ^ Alfa) ^ (1 / Beta)
+            MYdes = MnyRd * Math.Max(1.0 - (Math.Abs(MzEd) / MnZRD) ^ Alfa, 0) ^ (1 / Beta)
             ' MYdes is the weak axis moment that brings the ratio to exactly 1 at the current
             ' MzEd. With a Mz ratio of 0.5, Alfa = 2 and Beta = 1, it is 0.75 MnyRd. A negative
             ' result is reported as zero remaining capacity.
             MYdes = Math.Max(MYdes, 0)
             MyCalc.Add_SimpleEqual("Weak axis bending capacity, M", "yCAP", Math.Round(MYdes, MyI.RoundM), MyI.UnitM & " section 9.3.1.1")
             'Strong Axis check
-            MXdes = MnZRD * (1.0 - (Math.Abs(MyEd) / MnyRd) ^ Beta) ^ (1 / Alfa)
+            MXdes = MnZRD * Math.Max(1.0 - (Math.Abs(MyEd) / MnyRd) ^ Beta, 0) ^ (1 / Alfa)
             ' This mirrors the weak axis step with the exponents swapped. It holds MyEd fixed and
             ' solves for the strong axis moment.
             MXdes = Math.Max(MXdes, 0)
