@@ -156,6 +156,7 @@ Partial Module MOD_SteelBeamCalculator
             MyCalc.Add_SimpleEqual("Based on buckling curve for torsional flexural in weak axis imperfection factor " & GREEK_ALPHA, "y", Math.Round(ALPHA, 3), "")
             Dim X_T As Double = EC7_Compression_Buckling_PHIfactor(ALPHA, Lamda_T, MyCalc, "T")
             Dim Kappa_T As Double = EC7_Compression_Bucling_Xfactor(X_T, Lamda_T, MyCalc, "T")
+            Kappa_T = Math.Min(Kappa_T, 1.0)
             ' For example, Kappa_T = 0.8, A = 5000, Fy = 355 and GammaM1 = 1.0 give 1,420,000 in
             ' the converted force units.
             EC7_TorsionalFlexural_NbRd = Kappa_T * S.A * Fy * MyI.ConvFY / GammaM1
