@@ -125,7 +125,7 @@ Partial Module MOD_SteelBeamCalculator
             ' Only half of bf enters the ratio, so S.bf is taken as the full flange width. A zero
             ' tf gives an infinite ratio and Class 4.
             FlangeQuotient = 0.5 * S.bf / S.tf
-            MyCalc.Add_TwoParameterFractionExtended("b/T = 0.5 bf/tf", "", "0.5 b", "f", "", "t", "w", "", Round(FlangeQuotient, 3), " ", Round(S.T, MyI.RoundDX), 1.0#, 1.0#, Round(S.tw, MyI.RoundDX))
+            MyCalc.Add_TwoParameterFractionExtended("b/T = 0.5 bf/tf", "", "0.5 b", "f", "", "t", "f", "", Round(FlangeQuotient, 3), " ", Round(0.5 * S.bf, MyI.RoundDX), 1.0#, 1.0#, Round(S.tf, MyI.RoundDX))
             If FlangeQuotient > __LimClass1 And FlangeQuotient <= __LimClass2 Then
                 FlangeClass = 2
                 MyCalc.Add_SimpleText("b/T between flange class 1 and 2 limits. Flange classified as Class 2")
