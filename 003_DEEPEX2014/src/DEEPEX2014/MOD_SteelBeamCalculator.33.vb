@@ -218,7 +218,7 @@ Partial Module MOD_SteelBeamCalculator
                 'Flange SECTION SLENDERNESS
                 CBW = 0.5 * S.bf / S.tf
                 'output section slenderness value
-                .Add_TwoParameterFractionExtended("b/T = 0.5 bf/tf", "", "0.5 b", "f", "", "t", "w", "", Math.Round(CBW, 3), " ", Math.Round(S.T, MyI.RoundDX), 1.0, 1.0, Math.Round(S.tw, MyI.RoundDX))
+                .Add_TwoParameterFractionExtended("b/T = 0.5 bf/tf", "", "0.5 b", "f", "", "t", "f", "", Math.Round(CBW, 3), " ", Math.Round(0.5 * S.bf, MyI.RoundDX), 1.0, 1.0, Math.Round(S.tf, MyI.RoundDX))
                 'CALCULATE EFFECTIVE Zpl BASED ON FLANGE LIMITS
                 'CLASS 3 EFFECTIVE PLASTIC SECTION MODULUS
                 ZeffA = (LB3 / CBW) - 1
@@ -270,7 +270,7 @@ Partial Module MOD_SteelBeamCalculator
                 .Add_TwoParameterMultiply("Flange class 3 limit " & GREEK_BETA, "3f", "40", "", GREEK_Epsilon, "", Math.Round(LB3, 3), ", Table 11")
                 'overall flange section slenderness
                 CBW = 0.5 * S.bf / S.tf
-                .Add_TwoParameterFractionExtended("b/T = 0.5 bf/tf", "", "0.5 b", "f", "", "t", "w", "", Math.Round(CBW, 3), " ", Math.Round(S.T, MyI.RoundDX), 1.0, 1.0, Math.Round(S.tw, MyI.RoundDX))
+                .Add_TwoParameterFractionExtended("b/T = 0.5 bf/tf", "", "0.5 b", "f", "", "t", "f", "", Math.Round(CBW, 3), " ", Math.Round(0.5 * S.bf, MyI.RoundDX), 1.0, 1.0, Math.Round(S.tf, MyI.RoundDX))
                 'CLASS 3 EFFECTIVE PLASTIC SECTION MODULUS
                 ZeffA = (LB3 / CBW) - 1
                 ZeffB = (LB3 / LB2) - 1
@@ -338,7 +338,7 @@ Partial Module MOD_SteelBeamCalculator
                 'Flange SECTION SLENDERNESS
                 CBW = S.bf / S.tf
                 'output section slenderness value
-                .Add_TwoParameterFractionExtended("b/T = bf/tf", "", "b", "f", "", "t", "w", "", Math.Round(CBW, 3), " ", Math.Round(S.T, MyI.RoundDX), 1.0, 1.0, Math.Round(S.tw, MyI.RoundDX))
+                .Add_TwoParameterFractionExtended("b/T = bf/tf", "", "b", "f", "", "t", "f", "", Math.Round(CBW, 3), " ", Math.Round(S.bf, MyI.RoundDX), 1.0, 1.0, Math.Round(S.tf, MyI.RoundDX))
                 'CALCULATE EFFECTIVE Zpl BASED ON FLANGE LIMITS
                 'CLASS 3 EFFECTIVE PLASTIC SECTION MODULUS
                 ZeffA = (LB3 / CBW) - 1
