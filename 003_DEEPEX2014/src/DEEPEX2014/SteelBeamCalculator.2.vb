@@ -87,7 +87,7 @@ Partial Module MOD_SteelBeamCalculator
             ' The outstand width is taken as half the flange width, bf/2, measured against the
             ' flange thickness.
             aF = 0.5 * S.bf / S.tf
-            Call MyCalc.Add_TwoParameterFractionExtended("b/T = 0.5 bf/tf", "", "0.5 b", "f", "", "t", "w", "", Math.Round(aF, 3), " ", Math.Round(S.T, MyI.RoundDX), 1, 1, Math.Round(S.tw, MyI.RoundDX))
+            Call MyCalc.Add_TwoParameterFractionExtended("b/T = 0.5 bf/tf", "", "0.5 b", "f", "", "t", "f", "", Math.Round(aF, 3), " ", Math.Round(0.5 * S.bf, MyI.RoundDX), 1, 1, Math.Round(S.tf, MyI.RoundDX))
             ' The flange interpolation is linear in slenderness, unlike the squared web term
             ' above. For example, with Epsilon 1, an internal flange (B1 = 32, B2 = 40) and b/T =
             ' 36: w1 = 0.111, w2 = 0.25, so Z = Sxx + 0.444 (Zxx - Sxx).
@@ -132,7 +132,7 @@ Partial Module MOD_SteelBeamCalculator
             Call MyCalc.Add_TwoParameterMultiply("Flange class 2 limit " & GREEK_BETA, "2f", "32", "", GREEK_Epsilon, "", Math.Round(B1, 3), ", Table 7.1")
             Call MyCalc.Add_TwoParameterMultiply("Flange class 3 limit " & GREEK_BETA, "3f", "40", "", GREEK_Epsilon, "", Math.Round(B2, 3), ", Table 7.1")
             B3 = 0.5 * S.bf / S.tf
-            Call MyCalc.Add_TwoParameterFractionExtended("b/T = 0.5 bf/tf", "", "0.5 b", "f", "", "t", "w", "", Math.Round(B3, 3), " ", Math.Round(S.T, MyI.RoundDX), 1, 1, Math.Round(S.tw, MyI.RoundDX))
+            Call MyCalc.Add_TwoParameterFractionExtended("b/T = 0.5 bf/tf", "", "0.5 b", "f", "", "t", "f", "", Math.Round(B3, 3), " ", Math.Round(0.5 * S.bf, MyI.RoundDX), 1, 1, Math.Round(S.tf, MyI.RoundDX))
             w1 = B2 / B3 - 1
             w2 = B2 / B1 - 1
             ' For weak-axis bending of an I-section only the flanges are checked. The cap at Zyy
@@ -176,7 +176,7 @@ Partial Module MOD_SteelBeamCalculator
             Call MyCalc.Add_TwoParameterMultiply("Flange class 3 limit " & GREEK_BETA, "3f", "40", "", GREEK_Epsilon, "", Math.Round(B2, 3), ", Table 11")
             ' For an RHS the full flange width bf is compared with tf, not half of it.
             B3 = S.bf / S.tf
-            Call MyCalc.Add_TwoParameterFractionExtended("b/T = bf/tf", "", "b", "f", "", "t", "w", "", Math.Round(B3, 3), " ", Math.Round(S.T, MyI.RoundDX), 1, 1, Math.Round(S.tw, MyI.RoundDX))
+            Call MyCalc.Add_TwoParameterFractionExtended("b/T = bf/tf", "", "b", "f", "", "t", "f", "", Math.Round(B3, 3), " ", Math.Round(S.bf, MyI.RoundDX), 1, 1, Math.Round(S.tf, MyI.RoundDX))
             w1 = B2 / B3 - 1
             w2 = B2 / B1 - 1
             C = S.Sxx + (S.Zxx - S.Sxx) * w1 / w2
@@ -209,7 +209,7 @@ Partial Module MOD_SteelBeamCalculator
             Call MyCalc.Add_TwoParameterMultiply("Flange class 2 limit " & GREEK_BETA, "2f", "32", "", GREEK_Epsilon, "", Math.Round(B1, 3), ", Table 11")
             Call MyCalc.Add_TwoParameterMultiply("Flange class 3 limit " & GREEK_BETA, "3f", "40", "", GREEK_Epsilon, "", Math.Round(B2, 3), ", Table 11")
             B3 = S.bf / S.tf
-            Call MyCalc.Add_TwoParameterFractionExtended("b/T = bf/tf", "", "b", "f", "", "t", "w", "", Math.Round(B3, 3), " ", Math.Round(S.T, MyI.RoundDX), 1, 1, Math.Round(S.tw, MyI.RoundDX))
+            Call MyCalc.Add_TwoParameterFractionExtended("b/T = bf/tf", "", "b", "f", "", "t", "f", "", Math.Round(B3, 3), " ", Math.Round(S.bf, MyI.RoundDX), 1, 1, Math.Round(S.tf, MyI.RoundDX))
             w1 = B2 / B3 - 1
             w2 = B2 / B1 - 1
             C = S.Syy + (S.Zyy - S.Syy) * w1 / w2
