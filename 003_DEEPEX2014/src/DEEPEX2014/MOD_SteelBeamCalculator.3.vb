@@ -540,7 +540,7 @@ Partial Module MOD_SteelBeamCalculator
             Myst &= MyS.Section & vbNewLine
             MyString &= (Myst & vbNewLine)
 
-            Myst = "Dead Load Moments: MxDL= " & Math.Round(MyL.MxDL, 2) & " k-ft, MyDL= " & Math.Round(MyL.MyDL) & " k-ft"
+            Myst = "Dead Load Moments: MxDL= " & Math.Round(MyL.MxDL, 2) & " k-ft, MyDL= " & Math.Round(MyL.MyDL, 2) & " k-ft"
             MyString &= (Myst & vbNewLine)
 
             '----------------------------------------------------------------------------------------------
