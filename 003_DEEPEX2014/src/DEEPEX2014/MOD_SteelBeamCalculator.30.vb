@@ -295,7 +295,7 @@ Partial Module MOD_SteelBeamCalculator
             S1 &= MyS.Section & vbCrLf
             MyCalc.Add_SimpleText(S1)
             TEXT_OUTPUT &= S1 & vbCrLf
-            S1 = "Dead Load Moments: MxDL= " & Math.Round(MyL.MxDL, 2) & MyI.UnitM & ", MyDL= " & Math.Round(MyL.MyDL) & " " & MyI.UnitM
+            S1 = "Dead Load Moments: MxDL= " & Math.Round(MyL.MxDL, 2) & MyI.UnitM & ", MyDL= " & Math.Round(MyL.MyDL, 2) & " " & MyI.UnitM
             TEXT_OUTPUT &= S1 & vbCrLf
 
             Dim MaX As Double
