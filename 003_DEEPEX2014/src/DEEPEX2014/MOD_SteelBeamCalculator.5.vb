@@ -566,7 +566,7 @@ Partial Module MOD_SteelBeamCalculator
             txt = txt & tmpStr & vbCrLf
 
 
-            tmpStr = "Dead Load Moments: MxDL= " & Math.Round(MyL.MxDL, 2) & " k-ft, MyDL= " & Math.Round(MyL.MyDL) & " k-ft"
+            tmpStr = "Dead Load Moments: MxDL= " & Math.Round(MyL.MxDL, 2) & " k-ft, MyDL= " & Math.Round(MyL.MyDL, 2) & " k-ft"
             MyCalc.Add("<row><c><x v='" & tmpStr & "'/></c></row>")
             txt = txt & tmpStr & vbCrLf
 
