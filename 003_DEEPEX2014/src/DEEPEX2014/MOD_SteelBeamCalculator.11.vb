@@ -334,7 +334,7 @@ Partial Module MOD_SteelBeamCalculator
             TotString = TotString & Istring & vbCrLf
 
             'Write force to screen
-            ForceString = "Dead Load Moments: MxDL= " & Math.Round(MyL.MxDL, 2) & " k-ft, MyDL= " & Math.Round(MyL.MyDL) & " k-ft"
+            ForceString = "Dead Load Moments: MxDL= " & Math.Round(MyL.MxDL, 2) & " k-ft, MyDL= " & Math.Round(MyL.MyDL, 2) & " k-ft"
             TotString = TotString & ForceString & vbCrLf
 
             ' Tension is passed as zero axial stress, so compactness is judged as for pure
