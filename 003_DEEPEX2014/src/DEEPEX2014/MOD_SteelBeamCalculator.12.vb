@@ -259,7 +259,7 @@ Partial Module MOD_SteelBeamCalculator
             Myt2 = Myt2 & Myt & vbCrLf
             Myt = "Dead Load Moments: " & _
                         "MxDL= " & Math.Round(MyL.MxDL, 2) & " k-ft, " & _
-                        "MyDL= " & Math.Round(MyL.MyDL) & " k-ft"
+                        "MyDL= " & Math.Round(MyL.MyDL, 2) & " k-ft"
             Myt2 = Myt2 & Myt & vbCrLf
 
 
