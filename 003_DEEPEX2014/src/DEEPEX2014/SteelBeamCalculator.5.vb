@@ -103,7 +103,7 @@ Partial Module MOD_SteelBeamCalculator
             '*******************************************************************
             '**************** DEAD LOAD MOMENTS DEFINITION *********************
             '*******************************************************************
-            msg = "Dead Load Moments: MxDL= " & Math.Round(MyL.MxDL, 2) & MyI.UnitM & " , MyDL= " & Math.Round(MyL.MyDL) & MyI.UnitM
+            msg = "Dead Load Moments: MxDL= " & Math.Round(MyL.MxDL, 2) & MyI.UnitM & " , MyDL= " & Math.Round(MyL.MyDL, 2) & MyI.UnitM
             MyXML.MyRow.Add("<row><c><x v='" & msg & "'/></c></row>")
             strResult &= msg & vbNewLine
             '*******************************************************************
