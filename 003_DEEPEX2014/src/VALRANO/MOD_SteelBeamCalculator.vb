@@ -56,7 +56,7 @@ Partial Module MOD_SteelBeamCalculator
             ' text.
             mes = mes & MyS.Section & vbCrLf
             Dim Text As String = mes & vbCrLf
-            mes = "Dead Load Moments: MxDL= " & Math.Round(MyL.MxDL, 2) & " k-ft, MyDL= " & Math.Round(MyL.MyDL) & " k-ft"
+            mes = "Dead Load Moments: MxDL= " & Math.Round(MyL.MxDL, 2) & " k-ft, MyDL= " & Math.Round(MyL.MyDL, 2) & " k-ft"
             MyXML.MyRow.Add("<row><c><x v='" & mes & "'/></c></row>")
             Text = Text & mes & vbCrLf
             ' The KL/r check goes into the report text only.
