@@ -118,7 +118,7 @@ Partial Module MOD_SteelBeamCalculator
                 ' Fa * A equals the unfactored Pa, so this is PhiB times Pn.
                 MyB.Pa = MyB.Fa * MyS.A * PhiB
                 MyXML.Add_TwoParameterMultiply("P", "r", GREEK_PHI, "t", "P", "n", Math.Round(MyB.Pa, 3), "kips", Phi, Math.Round(Pn_raw, 3) & "k")
-                Text = Text & "All. Tension Cap f Pn= " & Math.Round(MyB.Pa, 2) & " k"
+                Text = Text & "All. Tension Cap f Pn= " & Math.Round(MyB.Pa, 2) & " k" & vbCrLf
             End If
 
             Dim Lamda As Double
