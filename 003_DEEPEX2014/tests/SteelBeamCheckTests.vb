@@ -101,4 +101,31 @@ Public Class SteelBeamCheckTests
         Assert.InRange(CDbl(a(13)), 0.768 - 0.000001, 0.768 + 0.000001)
     End Sub
 
+    <Fact>
+    Public Sub Hk2021TensionWithBendingGivesAFiniteRatio()
+        Dim C() As MOD_SteelCodes.Steel_Code = Nothing
+        MOD_SteelCodes.Set_SteelDesign_Codes(C)
+        Dim HK As MOD_SteelCodes.Steel_Code = C.First(Function(x) x IsNot Nothing AndAlso x.Index = 32)
+        Dim MyI As New MODprojectInfo.ProjectInformation
+        MODprojectInfo.ResetProjectInfo(MyI, 2)
+        ' IPE 300, S275, in cm (unit system 2: cm, MPa, kN, m)
+        Dim S As New MOD_SteelBeams.SteelBeam
+        With S
+            .DES = "IPE300" : .Section = "IPE300" : .Type = 0 : .E = 200000 : .Fy = 275 : .A = 53.81
+            .D = 30 : .bf = 15 : .tw = 0.71 : .tf = 1.07 : .k = 2.57 : .T = 24.86
+            .Sxx = 557.1 : .Syy = 80.5 : .Zxx = 628.4 : .Zyy = 125.2 : .Ixx = 8356 : .Iyy = 603.8
+            .rX = 12.46 : .rY = 3.35 : .rT = 4.0 : .J = 20.12 : .Cw = 125900
+        End With
+        Dim B As New MOD_SteelBeams.Beam_Check
+        B.Lx = 3 : B.Ly = 3 : B.Lb = 3 : B.Kx = 1 : B.Ky = 1 : B.Cb = 1 : B.CmX = 1 : B.CmY = 1
+        ' 100 kN tension with 20 kNm about the strong axis
+        Dim L As New MOD_Loads.BeamLoad
+        L.P = -100 : L.Mx = 20
+        Dim a() As Object = {S, B, L, MyI, HK, New MOD_XmlResults.MyXML_Result, "", False, False}
+        Calc("HK2021_Analyze", a)
+        B = CType(a(1), MOD_SteelBeams.Beam_Check)
+        ' the moment term divides by the section's moment capacity (at most Mpl = Zxx Fy), not by zero
+        Assert.InRange(B.StressCheck, 100 / (53.81 * 275 * 0.1) + 20 / (628.4 * 275 * 0.1 * 0.01) - 0.001, 1.0)
+    End Sub
+
 End Class
