@@ -128,4 +128,21 @@ Public Class SteelBeamCheckTests
         Assert.InRange(B.StressCheck, 100 / (53.81 * 275 * 0.1) + 20 / (628.4 * 275 * 0.1 * 0.01) - 0.001, 1.0)
     End Sub
 
+    <Fact>
+    Public Sub As4100SlendernessReductionUsesShearModulusOfPoisson03()
+        Dim MyI As New MODprojectInfo.ProjectInformation
+        MODprojectInfo.ResetProjectInfo(MyI, 2)
+        ' IPE 300 in cm, E 200000 MPa, effective length 3 m, Ms 170 kNm
+        Dim S As New MOD_SteelBeams.SteelBeam
+        S.Type = 0 : S.E = 200000 : S.Iyy = 603.8 : S.J = 20.12 : S.Cw = 125900
+        Dim a() As Object = {S, New MOD_SteelBeams.Beam_Check, MyI, 170.0, New MOD_XmlResults.MyXML_Result, 3.0}
+        Dim alpha As Double = CDbl(Calc("AS4100_alpha_s", a))
+        ' G = E / (2 (1 + 0.3)) = E / 2.6; Moa = [m1 (G J + m2)]^0.5 in kNm (kN, cm: / 100)
+        Dim m1 As Double = Math.PI ^ 2 * 20000.0 * 603.8 / 300 ^ 2
+        Dim m2 As Double = Math.PI ^ 2 * 20000.0 * 125900 / 300 ^ 2
+        Dim Moa As Double = Math.Sqrt(m1 * (20000.0 / 2.6 * 20.12 + m2)) / 100
+        Dim expect As Double = 0.6 * (Math.Sqrt((170 / Moa) ^ 2 + 3) - 170 / Moa)
+        Assert.InRange(alpha, expect - 0.00001, expect + 0.00001)
+    End Sub
+
 End Class
