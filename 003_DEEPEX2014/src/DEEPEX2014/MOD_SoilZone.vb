@@ -952,7 +952,7 @@ MyNEXT:
             If IsActive IsNot Nothing Then NN = IsActive.Count - 1
             If NN < nSTMAX Then
                 For i = NN + 1 To nSTMAX
-                    If IsActive.Count > 0 Then IsActive.Add(IsActive(IsActive.Count - 1)) Else IsActive.Add(True)
+                    AddStage()
                 Next
             ElseIf NN > nSTMAX Then
                 For i = NN To nSTMAX + 1 Step -1
@@ -1333,7 +1333,6 @@ MyNEXT:
                                     PT.Add(New MOD_NodeClass.NODE With {.X = MyND.X, .Y = MyND.Y, .Z = zTOP})
                                 End If
                             Next
-                            SetMinMaxXY()
                         End If
                     End If
             End Select
