@@ -306,7 +306,6 @@ Partial Module MOD_SoilCodes
                             Sets.Add(New Pile_ResistaceFactorsAASHTO_SET)
                         End While
                         For Each fsChild As XmlNode In fChild.ChildNodes
-                            j = CInt(fChild.Attributes("ID").Value)
                             Select Case fsChild.LocalName
                                 Case "TipResist"
                                     Sets(j).TipResist = CDbl(fsChild.InnerText)
