@@ -329,13 +329,13 @@ Partial Module MOD_SteelBeamCalculator
                 StartItem = 0
                 EndItem = 0
                 Fy_START = BS5950_Return_Fy_from_Lamda(MyArrFy(StartItem), Lamda)
-                MyBucklingFy_MPA = MyFy_MPA * Fy_START / MyFy_MPA
+                MyBucklingFy_MPA = Fy_START
             Else
                 If MyFy_MPA >= MyArrFy(Uy) Then
                     StartItem = Uy
                     EndItem = Uy
                     Fy_START = BS5950_Return_Fy_from_Lamda(MyArrFy(StartItem), Lamda)
-                    MyBucklingFy_MPA = MyFy_MPA * Fy_START / MyFy_MPA
+                    MyBucklingFy_MPA = Fy_START
                 Else
                     ' fy lies strictly inside the range here. The start index must therefore be
                     ' that of the grade just below fy, which keeps StartItem + 1 in bounds.
