@@ -42,8 +42,6 @@ Partial Module MOD_SlopeStabl
                     ' This is a valid analysis result
                     If MySur.FSrot < GlobalBestFS Then
                         ' This is a new global best, store it for potential refinement
-                        GlobalBestFS = MySur.FSrot
-                        surface.Copy(surface, GlobalBestSurface)
                         LocalRefinementSlidingSurface = DirectCast(MySur.MemberwiseClone(), SlidingSurface)
                         ' MemberwiseClone is a shallow copy, so array and object fields stay
                         ' shared with MySur.
