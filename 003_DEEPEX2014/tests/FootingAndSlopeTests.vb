@@ -89,7 +89,7 @@ Public Class FootingAndSlopeTests
     ''' A vertical cut 10 high in one soil (left ground at 0 for x &lt; 0, right ground at 10),
     ''' dry, no wall at this stage, with the search settings a new section gets.
     ''' </summary>
-    Private Shared Function Cut(ByVal c As Double, ByVal phi As Double, ByRef P3 As MOD_3D_Project.Project3D_Deep, ByRef SS As SlopeSearch, ByRef Bor As MOD_BoringClass.Boring, ByRef SL As List(Of MODsoils.Soil)) As MOD_DesignSectionClass.DesignSection
+    Friend Shared Function Cut(ByVal c As Double, ByVal phi As Double, ByRef P3 As MOD_3D_Project.Project3D_Deep, ByRef SS As SlopeSearch, ByRef Bor As MOD_BoringClass.Boring, ByRef SL As List(Of MODsoils.Soil)) As MOD_DesignSectionClass.DesignSection
         P3 = New MOD_3D_Project.Project3D_Deep
         ReDim P3.WallSections(0) : P3.WallSections(0) = New MOD_Walls.Wall
         MOD_3D_Project.Project3D = P3

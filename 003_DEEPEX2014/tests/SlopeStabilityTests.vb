@@ -82,37 +82,6 @@ Public Class SlopeStabilityTests
         Assert.Equal(2, Q.PileCapStripMode)
         Assert.Equal(1.5, Q.PileCapWidthUser, 9)
     End Sub
-    ''' <summary>
-    ''' A vertical cut 10 high in one soil (left ground at 0 for x &lt; 0, right ground at 10),
-    ''' dry, no wall at this stage, with the search settings a new section gets (as in
-    ''' FootingAndSlopeTests).
-    ''' </summary>
-    Private Shared Function Cut(ByVal c As Double, ByVal phi As Double, ByRef P3 As MOD_3D_Project.Project3D_Deep, ByRef SS As SlopeSearch, ByRef Bor As MOD_BoringClass.Boring, ByRef SL As List(Of MODsoils.Soil)) As MOD_DesignSectionClass.DesignSection
-        P3 = New MOD_3D_Project.Project3D_Deep
-        ReDim P3.WallSections(0) : P3.WallSections(0) = New MOD_Walls.Wall
-        MOD_3D_Project.Project3D = P3
-        SL = New List(Of MODsoils.Soil) From {New MODsoils.Soil, New MODsoils.Soil}
-        SL(1).FR = phi : SL(1).gt = 20 : SL(1).gd = 20 : SL(1).c = c
-        Bor = New MOD_BoringClass.Boring
-        Bor.MyLayers(1).EL = 10 : Bor.MyLayers(1).LayerIndx = 1
-        P3.Borings.Add(Bor)
-        Dim DS As New MOD_DesignSectionClass.DesignSection
-        DS.ProjectInfo = New MODprojectInfo.ProjectInformation
-        MODprojectInfo.ResetProjectInfo(DS.ProjectInfo, 2)
-        DS.Staging.Add(New MOD_StageHolders.StageHolder)
-        Dim ST As New MOD_StageClass.Stage
-        ST.SurfaceL = {New Dpoint With {.X = -50, .Y = 0}, New Dpoint With {.X = 0, .Y = 0}}
-        ST.SurfaceR = {New Dpoint With {.X = 0, .Y = 10}, New Dpoint With {.X = 50, .Y = 10}}
-        ST.Water.Z = -100
-        ST.BaseWallIsActive = False
-        DS.Staging(0).S.Add(ST)
-        SS = New SlopeSearch
-        DefaultSlopeSearch(SS, DS)
-        ' the Morgenstern-Price settings that the project reader gives a section without them
-        SS.MP_FSinitial = 1 : SS.MP_mEXP = 1 : SS.MP_vEXP = 1 : SS.MP_LamdaZero = 0
-        DS.SlopeSR = {SS}
-        Return DS
-    End Function
 
     <Fact>
     Public Sub TensionCrackMovesTheRightEndToTheCrackDepth()
@@ -121,7 +90,7 @@ Public Class SlopeStabilityTests
         Dim keep As MOD_3D_Project.Project3D_Deep = MOD_3D_Project.Project3D
         Try
             Dim P3 As MOD_3D_Project.Project3D_Deep = Nothing, SS As SlopeSearch = Nothing, Bor As MOD_BoringClass.Boring = Nothing, SL As List(Of MODsoils.Soil) = Nothing
-            Dim DS = Cut(100, 0, P3, SS, Bor, SL)
+            Dim DS = FootingAndSlopeTests.Cut(100, 0, P3, SS, Bor, SL)
             SS.UseTensionCrack = True : SS.Crack_Auto = False : SS.Crack_Depth = 3
             Dim Xs() As Double = {1, 2, 3, 4, 5, 6}, Ys() As Double = {0, 2, 4, 6, 8, 9}
             TensionCrack_AdjustSurface(Xs, Ys, DS, New General_SoilCode(0), Bor, 0, SL, SS, 1, False, False, P3)
@@ -139,7 +108,7 @@ Public Class SlopeStabilityTests
         Dim keep As MOD_3D_Project.Project3D_Deep = MOD_3D_Project.Project3D
         Try
             Dim P3 As MOD_3D_Project.Project3D_Deep = Nothing, SS As SlopeSearch = Nothing, Bor As MOD_BoringClass.Boring = Nothing, SL As List(Of MODsoils.Soil) = Nothing
-            Dim DS = Cut(10, 30, P3, SS, Bor, SL)
+            Dim DS = FootingAndSlopeTests.Cut(10, 30, P3, SS, Bor, SL)
             SS.UseTensionCrack = True : SS.Crack_Auto = True
             Dim Xs() As Double = {1, 2, 3, 4}, Ys() As Double = {10, 9, 7, 5}
             TensionCrack_AdjustSurface(Xs, Ys, DS, New General_SoilCode(0), Bor, 0, SL, SS, -1, False, False, P3)
@@ -169,7 +138,7 @@ Public Class SlopeStabilityTests
         Dim keep As MOD_3D_Project.Project3D_Deep = MOD_3D_Project.Project3D
         Try
             Dim P3 As MOD_3D_Project.Project3D_Deep = Nothing, SS As SlopeSearch = Nothing, Bor As MOD_BoringClass.Boring = Nothing, SL As List(Of MODsoils.Soil) = Nothing
-            Dim DS = Cut(100, 0, P3, SS, Bor, SL)
+            Dim DS = FootingAndSlopeTests.Cut(100, 0, P3, SS, Bor, SL)
             Dim S As New SlidingSurface
             S.Slices = {New SlopeSlice(0) With {.Xs1 = 1, .Xs2 = 3, .Zs1 = 9.6, .Zs2 = 9.6, .DX = 2}}
             Dim L As New MOD_LineLoads.LineLoad With {.X = 2, .IsActive = {True}, .Z = {9.8}, .Px = {10.0}, .Pz = {0.0}}
