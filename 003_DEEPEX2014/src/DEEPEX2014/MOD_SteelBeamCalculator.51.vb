@@ -91,7 +91,7 @@ Partial Module MOD_SteelBeamCalculator
             ElseIf ClassFlange1 > IS800_ApproxLimit2 And ClassFlange1 <= IS800_ApproxLimit3 Then
                 ClassFlange = 3
                 MyCalc.Add_SimpleText("Flange C/T between class 2 and 3 limits. Flange classified for axial and bending as Class 3")
-            ElseIf ClassFlange1 > IS800_ApproxLimit3 Then
+            ElseIf ClassFlange1 > IS800_ApproxLimit2 And ClassFlange1 > IS800_ApproxLimit3 Then
                 ClassFlange = 4
                 MyCalc.Add_SimpleText("Flange C/T greater than class 3 limit. Flange classified for axial and bending as Class 4")
             Else
