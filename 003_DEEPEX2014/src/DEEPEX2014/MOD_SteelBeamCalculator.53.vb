@@ -101,6 +101,8 @@ Namespace DEEPEX2014
                             ' Example: n = 0.3, alpha = 0.5 gives 0.7 / 0.75 = 0.933 Mdy.
                             Mydycapacity = Mdy * (1 - n) / (1 - 0.5 * SectionReduction)
                             MyCalc.Add_OneParameterMergeTwoParameterFraction("M", "ndy", "M", "dy", "", "1-n", "", "1-0.5 " & GREEK_ALPHA, "f", Round(Mydycapacity, MyI.RoundM), MyI.UnitM)
+                            Mydycapacity = Min(Mydycapacity, Mdy)
+                            MyCalc.Add_TwoParameterMinComma("M", "ndy", "M", "ndy", "M", "dy", Round(Mydycapacity, MyI.RoundM), MyI.UnitM)
 
                         Case 1
                             MyCalc.Add_SimpleText("Pipe sections follow section 9.3.1.2-e")
@@ -108,6 +110,8 @@ Namespace DEEPEX2014
                             ' 0.72 Mdy.
                             Mydycapacity = 1.04 * Mdy * (1 - n ^ 1.7)
                             MyCalc.Add_ThreeParameterMerge("M", "ndy", "M", "dy", "", "", "(", "1", "", "", "-", "n", "", "1.7", ")", Round(Mydycapacity, MyI.RoundM), MyI.UnitM)
+                            Mydycapacity = Min(Mydycapacity, Mdy)
+                            MyCalc.Add_TwoParameterMinComma("M", "ndy", "M", "ndy", "M", "dy", Round(Mydycapacity, MyI.RoundM), MyI.UnitM)
 
                         Case 3 'Channel sections
 
@@ -176,13 +180,13 @@ Namespace DEEPEX2014
                         Case 0 'Standard I and H
                             If S.IsWelded Then 'Welded sections
                                 MyCalc.Add_SimpleText("Welded I or H follow section 9.3.1.2-b")
-                                ' Unlike the weak-axis welded case, alpha is not capped at 0.5
+                                ' As in the weak-axis welded case, alpha is capped at 0.5
                                 ' here.
                                 SectionReduction = (S.A - 2 * S.bf * S.tf) / S.A 'Web rect / A
                                 MyCalc.Add_FractionTwoByOne(GREEK_ALPHA, "", "A -", "", "", "b t", "f", "", "A", "", "", Round(SectionReduction, 3), "")
                                 'alpha calculation
-                                n = Max(n, SectionReduction)
-                                MyCalc.Add_TwoParameterMaxComma("n", "", "n", "", GREEK_ALPHA, "", Round(n, 3), "")
+                                SectionReduction = Min(SectionReduction, 0.5)
+                                MyCalc.Add_TwoParameterMinComma(GREEK_ALPHA, "", GREEK_ALPHA, "", "0.5", "", Round(SectionReduction, 3), "")
                                 ' Example: n = 0.5, alpha = 0.4 gives 0.5 / 0.8 = 0.625 Mdz.
                                 Mydzcapacity = Mdz * (1 - n) / (1 - 0.5 * SectionReduction)
                                 MyCalc.Add_FractionTwoByOne("M", "ndz", "M", "dz", "", "(1-n)", "", "", "1 - " & GREEK_ALPHA, "", "", Round(Mydzcapacity, MyI.RoundM), MyI.UnitM)
@@ -208,11 +212,15 @@ Namespace DEEPEX2014
                             MyCalc.Add_TwoParameterMinComma(GREEK_ALPHA, "f", GREEK_ALPHA, "", "0.5", "", Round(SectionReduction, 3), "")
                             Mydzcapacity = Mdz * (1 - n) / (1 - 0.5 * SectionReduction)
                             MyCalc.Add_OneParameterMergeTwoParameterFraction("M", "ndz", "M", "dz", "", "1-n", "", "1-0.5 " & GREEK_ALPHA, "f", Round(Mydzcapacity, MyI.RoundM), MyI.UnitM)
+                            Mydzcapacity = Min(Mydzcapacity, Mdz)
+                            MyCalc.Add_TwoParameterMinComma("M", "ndz", "M", "ndz", "M", "dz", Round(Mydzcapacity, MyI.RoundM), MyI.UnitM)
 
                         Case 1
                             MyCalc.Add_SimpleText("Pipe sections follow section 9.3.1.2-e")
                             Mydzcapacity = 1.04 * Mdz * (1 - n ^ 1.7)
                             MyCalc.Add_ThreeParameterMerge("M", "ndz", "M", "dz", "", "", "(", "1", "", "", "-", "n", "", "1.7", ")", Round(Mydzcapacity, MyI.RoundM), MyI.UnitM)
+                            Mydzcapacity = Min(Mydzcapacity, Mdz)
+                            MyCalc.Add_TwoParameterMinComma("M", "ndz", "M", "ndz", "M", "dz", Round(Mydzcapacity, MyI.RoundM), MyI.UnitM)
 
                         Case 3 'Channel sections
                             MyCalc.Add_SimpleText("Channels treated as class 3")
