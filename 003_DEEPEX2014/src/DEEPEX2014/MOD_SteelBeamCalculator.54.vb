@@ -33,10 +33,10 @@ Namespace DEEPEX2014
                         ' non hybrid , symmetric I section
                         If IsWeakAxis = False Then
                             MyXML.Add_SimpleText("Examine symmetrical I member")
-                            ' The slenderness term here is Lb·ConvLD/rY, taken to the first power.
-                            ' Example with Fy = 50, E = 29000 and Lb/rY = 100: 27.5 - 0.000763·100
-                            ' gives about 27.42.
-                            Fa1 = 0.55 * MyS.Fy - 0.55 * (MyS.Fy ^ 2) / (6.3 * Math.PI ^ 2 * MyS.E) * (Lb * MyI.ConvLD / MyS.rY)
+                            ' The slenderness term here is Lb·ConvLD/rY, taken squared.
+                            ' Example with Fy = 50, E = 29000 and Lb/rY = 100: 27.5 - 0.000763·100^2
+                            ' gives about 19.87.
+                            Fa1 = 0.55 * MyS.Fy - 0.55 * (MyS.Fy ^ 2) / (6.3 * Math.PI ^ 2 * MyS.E) * (Lb * MyI.ConvLD / MyS.rY) ^ 2
 
                             MyXML.Add_SimpleEqual("F", "a.1" & myAXIS, "0.55 Fy - (0.55 Fy ^ 2) / (6.3 " & Mod_Math.GREEK_PI & "^ 2 * E) (Lb /rY))", CStr(Math.Round(Fa1, MyI.RoundF)) & MyI.UnitFy)
                             ' Example with Lb = 120, D = 12, ConvLD = 1, bf = 6 and tf = 0.5:
@@ -50,10 +50,11 @@ Namespace DEEPEX2014
                             Fa2 = ((0.4115486376202629 * MyS.E) / t)
 
 
-                            MyXML.Add_FractionSimple("F", "a.2" & myAXIS, "", "0.131 " & Mod_Math.GREEK_PI & " E", "", "", "", "m", "a.1" & myAXIS, "", "", CStr(Math.Round(K, MyI.RoundF)) & MyI.UnitFy, " ")
+                            MyXML.Add_FractionSimple("F", "a.2" & myAXIS, "", "0.131 " & Mod_Math.GREEK_PI & " E", "", "", "", "m", "a.1" & myAXIS, "", "", CStr(Math.Round(Fa2, MyI.RoundF)) & MyI.UnitFy, " ")
 
 
                             Dim Kmin As Object = Math.Min(Fa1, Fa2)
+                            K = Math.Min(K, Math.Min(Fa1, Fa2))
                             MyXML.Add_TwoParameterMinComma("F", "a.min" & myAXIS, "F", "a.1" & myAXIS, "F", "a.2" & myAXIS, Math.Round(Kmin, MyI.RoundF) & MyI.UnitFy, " ")
 
                             MyXML.Add_TwoParameterMinComma("F", "a" & myAXIS, "F", "a.min" & myAXIS, "F", "a.min" & myAXIS, CStr(Math.Round(K, MyI.RoundF)) & MyI.UnitFy, " ")
@@ -78,7 +79,7 @@ Namespace DEEPEX2014
                         ' The box section uses the kl/r passed in by the caller, not Lb, so the
                         ' caller decides which axis length applies.
                         Dim kl_r As Double = klByr
-                        Fa1 = 0.55 * MyS.Fy - 0.55 * (MyS.Fy ^ 2) / (6.3 * Math.PI ^ 2 * MyS.E) * (klByr)
+                        Fa1 = 0.55 * MyS.Fy - 0.55 * (MyS.Fy ^ 2) / (6.3 * Math.PI ^ 2 * MyS.E) * (klByr) ^ 2
                         MyXML.Add_SimpleEqual("F", "a.1" & myAXIS, "0.55 Fy - (0.55 Fy ^ 2) / (6.3 " & Mod_Math.GREEK_PI & "^ 2 * E) (k L /r))", CStr(Math.Round(Fa1, MyI.RoundF)) & MyI.UnitFy)
 
                         K = Math.Min(Fa1, K)
@@ -93,7 +94,7 @@ Namespace DEEPEX2014
                         MyXML.Add_SimpleEqual("m", "a.1" & myAXIS, "Lb D * Sqrt(1 + mu) / (bf * tf)", CStr(Math.Round(t, MyI.RoundF + 1)))
 
                         Fa2 = ((0.4115486376202629 * MyS.E) / t)
-                        MyXML.Add_FractionSimple("F", "a.2" & myAXIS, "", "0.131 " & Mod_Math.GREEK_PI & " E", "", "", "", "m", "a.1" & myAXIS, "", "", CStr(Math.Round(K, MyI.RoundF)) & MyI.UnitFy, " ")
+                        MyXML.Add_FractionSimple("F", "a.2" & myAXIS, "", "0.131 " & Mod_Math.GREEK_PI & " E", "", "", "", "m", "a.1" & myAXIS, "", "", CStr(Math.Round(Fa2, MyI.RoundF)) & MyI.UnitFy, " ")
 
                         K = Math.Min(K, Fa2)
 
@@ -130,7 +131,7 @@ Namespace DEEPEX2014
             ''' only the type 0 branch.
             ''' </summary>
             Public Function AREMA_2021_Fb2(ByRef S As DEEPEX2014.MOD_SteelBeams.SteelBeam, ByRef MyB As DEEPEX2014.MOD_SteelBeams.Beam_Check, ByRef MyI As DEEPEX2014.MODprojectInfo.ProjectInformation, ByRef MyXML As DEEPEX2014.MOD_XmlResults.MyXML_Result, ByRef Fcr As Double, ByRef Myy As Double) As Double
-                Dim KL_r As Double = (MyB.Ky * MyB.Ly * MyI.ConvLD / S.rX)
+                Dim KL_r As Double = (MyB.Ky * MyB.Ly * MyI.ConvLD / S.rY)
                 Dim K As Double = AREMA_2021_Fa_Bending(KL_r, S, MyI, MyXML, "yy", Myy, True, MyB.Lb)
 
 
