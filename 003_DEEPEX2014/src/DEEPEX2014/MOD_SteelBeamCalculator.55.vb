@@ -248,7 +248,7 @@ Partial Module MOD_SteelBeamCalculator
       ' Codes 0 and 1 mean nonslender, so Fcr comes straight from E3/E4. A slender non-pipe
       ' section recomputes Fcr below and then reduces it.
       If MyS.WebIsCompact <= 1 And MyS.FlangeIsCompact <= 1 Then
-        MyXML.MyRow.Add("<row><c><x v='Compact or noncompact section, limit for flexural buckling kL/r= 4.71'/></c><f v='1'><n><x v='E'/><s v='steel'/></n><d><x v='F'/><s v='y'/></d></f><c><x v=' = " & Round(MyKL_RY, 2) & "'/></c></row>")
+        MyXML.MyRow.Add("<row><c><x v='Compact or noncompact section, limit for flexural buckling kL/r= 4.71'/></c><f v='1'><n><x v='E'/><s v='steel'/></n><d><x v='F'/><s v='y'/></d></f><c><x v=' = " & Round(4.71 * Sqrt(MyS.E / MyS.Fy), 2) & "'/></c></row>")
         MyFcr = AISC_360_22_Fcr_E3_E4(MyKL_RCritical, MyS, MyB, MyEQ, MyXML, MyKL_RBB, MyKL_RYB, MyKL_RXB, "22")
       End If
 
@@ -327,7 +327,7 @@ Partial Module MOD_SteelBeamCalculator
               ' The effective web depth is D less Mynf thicknesses of MytwB.
               MyBeffw = MyS.D - Mynf * MytwB
 
-              MyQsw = AISC_360_EQ_E7_3(MyBeffw, MyBlambaWeb, MyRlambaFlange, MyFactor, ColumnElasticLimit, MyFcr, MyS.Fy, MyXML, "D")
+              MyQsw = AISC_360_EQ_E7_3(MyBeffw, MyBlambaWeb, MyRlambaWeb, MyFactor, ColumnElasticLimit, MyFcr, MyS.Fy, MyXML, "D")
 
               MyAe = Mynw * MyQsw * MytfB + Mynf * MyQS2 * MytwB
               Call MyXML.Add_SimpleEqual("A", "eff", "a.w D.eff tw + a.f Beff tf = " & Round(MyAe, 3), "in2")
