@@ -72,6 +72,9 @@ Partial Module MOD_SteelBeamCalculator
                     If MyU > 2 Then DT *= MyUnit.Dx
                 End If
             End If
+            ' A zero DR would likewise stop the diameter loops, so the range is covered from
+            ' Dmin to Dmax in one step instead.
+            If DR = 0 Then DR = Math.Max(Dmax - Dmin, DT)
 
             Dim MyBeam_view() As MOD_SteelBeams.SteelBeam
             Dim MyBeamCheck_view() As MOD_SteelBeams.Beam_Check
@@ -226,7 +229,7 @@ Partial Module MOD_SteelBeamCalculator
                     MyBeamCheck_view(k).CmY = MyB.CmY
 
                     If MyB.IncludeWeight = True Then
-                        MOD_SteelBeams.DL_Moments(MyBeamCheck_view(k), MyS.W * MyI.ConvWLtoF * FS_DL, MyL_view(k).MxDL, MyL_view(k).MyDL)
+                        MOD_SteelBeams.DL_Moments(MyBeamCheck_view(k), MyBeam_view(k).W * MyI.ConvWLtoF * FS_DL, MyL_view(k).MxDL, MyL_view(k).MyDL)
                     End If
 
                     Try
@@ -525,6 +528,8 @@ Partial Module MOD_SteelBeamCalculator
                         End If
                     Next
                 Else
+                    DepthMin = MyS.D - Dminus
+                    DepthMax = MyS.D + Dplus
                     For i = 0 To LastIndex
                         If Height(i) >= DepthMin And Height(i) <= DepthMax Then
                             If MyBeam(i).Type = MyS.Type Then
