@@ -146,6 +146,10 @@ Partial Module MOD_SteelBeamCalculator
                     WebIsCompact = 1
                     FlangeIsCompact = 1
                     ST = GREEK_Lamda & " smaller than " & GREEK_Lamda & "r pipe in compression classified as noncompact."
+                Else
+                    WebIsCompact = 2
+                    FlangeIsCompact = 2
+                    ST = GREEK_Lamda & " greater than " & GREEK_Lamda & "r pipe in compression classified as slender."
                 End If
                 ST = "Classify pipe section for compact/noncompact status for flexure, Table B4.1"
 
@@ -319,8 +323,8 @@ Partial Module MOD_SteelBeamCalculator
                 Dim LamdaP As Double
                 Dim LamdaR As Double
 
-                ' These unstiffened-element limits apply to every section type, pipe and HSS
-                ' included. For (E/Fy)^0.5 = 24.08 they are 13.49 and 24.80.
+                ' These unstiffened-element limits apply to every section type but the pipe,
+                ' which takes Eq. E7-7. For (E/Fy)^0.5 = 24.08 they are 13.49 and 24.80.
                 LamdaP = 0.56 * Math.Sqrt(MyS.E / MyS.Fy)
                 LamdaR = 1.03 * Math.Sqrt(MyS.E / MyS.Fy)
                 MyCalc.Add("<row><c><x v='" & GREEK_Lamda & "'/><s v='p'/><x v='= 0.56'/></c><f v='1'><n><x v='E'/><s v='steel'/></n><d><x v='f'/><s v='y'/></d></f><c><x v=' = " & Math.Round(LamdaP, 3) & "'/></c></row>")
@@ -329,9 +333,10 @@ Partial Module MOD_SteelBeamCalculator
                 ' A custom section of any other type matches none of these cases, so Lamda stays 0
                 ' and Qs = 1.
                 If MyS.Type = 0 Or MyS.Type = 3 Then
-                    ' The full flange width is used here, unlike the half width used for wide
-                    ' flanges during classification.
+                    ' As during classification, wide flanges use half the flange width and Type 3
+                    ' uses the full width.
                     Lamda = MyS.bf / MyS.tf '  (case 4) AISC 3.6, flanges in compression of maximum width of sections compoed of plates with uniform thickness, I shapes
+                    If MyS.Type = 0 Then Lamda = 0.5 * Lamda
                     ST = "" & GREEK_Lamda & "= bf/tf = " & Math.Round(Lamda, 2)
                     MyCalc.Add("<row><c><x v='" & GREEK_Lamda & "'/>><x v='='/></c><f v='0'><n><x v='b'/><s v='f'/></n><d><x v='t'/><s v='f'/></d></f><c><x v=' = " & Math.Round(Lamda, 2) & "'/></c></row>")
                 ElseIf MyS.Type = 1 Then 'PIPE (case 9) AISC 3.6
@@ -347,7 +352,11 @@ Partial Module MOD_SteelBeamCalculator
 
                 ST = "Determine Qs for unstiffened elements"
                 MyCalc.Add("<row><c><x v='" & ST & "'/></c></row>")
-                If Lamda <= LamdaP Then
+                If MyS.Type = 1 Then
+                    Qs = 0.038 * MyS.E / (MyS.Fy * Lamda) + 2.0 / 3.0
+                    ST = "Q= 0.038 E/(Fy " & GREEK_Lamda & ") + 2/3= " & Math.Round(Qs, 3) & " Eq. E7-7"
+                    MyCalc.Add("<row><c><x v='" & ST & "'/></c></row>")
+                ElseIf Lamda <= LamdaP Then
                     Qs = 1.0
                     MyCalc.Add("<row><c><x v='Q'/><s v='s'/><x v='= 1.0 Eq. E7-4'/></c></row>")
                 ElseIf Lamda > LamdaP And Lamda < LamdaR Then
