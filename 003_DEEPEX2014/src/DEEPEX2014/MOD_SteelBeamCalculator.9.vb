@@ -186,12 +186,17 @@ Partial Module MOD_SteelBeamCalculator
 
 
                 ' A pipe has one wall ratio, so both compression flags are set together. A ratio
-                ' above lamdaR leaves them at the 0 set at the top.
+                ' above lamdaR sets them to slender (2).
                 If lamda <= lamdaR Then
                     WebIsCompact = 1
                     FlangeIsCompact = 1
                     myEXP = GREEK_Lamda & " smaller than " & GREEK_Lamda &
                             "r pipe in compression classified as noncompact."
+                Else
+                    WebIsCompact = 2
+                    FlangeIsCompact = 2
+                    myEXP = GREEK_Lamda & " greater than " & GREEK_Lamda &
+                            "r pipe in compression classified as slender."
                 End If
 
                 'this part is used for bending in round pipes and tubes
@@ -406,10 +411,11 @@ Partial Module MOD_SteelBeamCalculator
                 MyCalc.Add("<row><c><x v='" & GREEK_Lamda & "'/><s v='p'/><x v='= 0.56'/></c><f v='1'><n><x v='E'/><s v='steel'/></n><d><x v='f'/><s v='y'/></d></f><c><x v=' = " & Math.Round(lamdaP, 3) & "'/></c></row>")
                 MyCalc.Add("<row><c><x v='" & GREEK_Lamda & "'/><s v='r'/><x v='= 1.03'/></c><f v='1'><n><x v='E'/><s v='steel'/></n><d><x v='f'/><s v='y'/></d></f><c><x v=' = " & Math.Round(Lamdar, 3) & "'/></c></row>")
 
-                ' Here the flange ratio uses the full bf. A type not listed leaves lamda at 0,
-                ' which gives Qs = 1.
+                ' Here the flange ratio uses half of bf for wide flanges and the full bf for tees.
+                ' A type not listed leaves lamda at 0, which gives Qs = 1.
                 If MyS.Type = MOD_SteelBeams.E_SteelSection.WIDE_FLG_SECTION Or MyS.Type = MOD_SteelBeams.E_SteelSection.AISC_T_SECTION Then
                     lamda = MyS.bf / MyS.tf
+                    If MyS.Type = MOD_SteelBeams.E_SteelSection.WIDE_FLG_SECTION Then lamda = 0.5 * lamda
                     myExp = GREEK_Lamda & "= bf/tf = " & Math.Round(lamda, 2)
                     MyCalc.Add("<row><c><x v='" & GREEK_Lamda & "'/>><x v='='/></c><f v='0'><n><x v='b'/><s v='f'/></n><d><x v='t'/><s v='f'/></d></f><c><x v=' = " & Math.Round(lamda, 2) & "'/></c></row>")
                 ElseIf MyS.Type = MOD_SteelBeams.E_SteelSection.ROUND_PIPE Then
@@ -426,7 +432,11 @@ Partial Module MOD_SteelBeamCalculator
                 MyCalc.Add("<row><c><x v='" & myExp & "'/></c></row>")
 
                 ' The band has a strict upper bound, so a ratio equal to Lamdar uses Eq. E7-6.
-                If lamda <= lamdaP Then
+                If MyS.Type = MOD_SteelBeams.E_SteelSection.ROUND_PIPE Then
+                    qs = 0.038 * MyS.E / (MyS.Fy * lamda) + 2.0 / 3.0
+                    myExp = "Q= 0.038 E/(Fy " & GREEK_Lamda & ") + 2/3= " & Math.Round(qs, 3) & " Eq. E7-7"
+                    MyCalc.Add("<row><c><x v='" & myExp & "'/></c></row>")
+                ElseIf lamda <= lamdaP Then
 
                     qs = 1.0
                     MyCalc.Add("<row><c><x v='Q'/><s v='s'/><x v='= 1.0 Eq. E7-4'/></c></row>")
