@@ -172,7 +172,7 @@ L0:
                                     MyCalc.Add_SimpleText("Based on name section is classified as H")
                                     Myct = 2
                                 End If
-                                MyCalc.Add_SimpleEqual("t", "f", Math.Round(S.tf, MyI.RoundDX), MyI.UnitD & " smaller equal to " & Math.Round(tf0, MyI.RoundDX))
+                                MyCalc.Add_SimpleEqual("t", "f", Math.Round(S.tf, MyI.RoundDX), MyI.UnitD & " smaller equal to " & Math.Round(tf0s, MyI.RoundDX))
                             Else
                                 'Cond 2
                                 Myct = 2
@@ -180,7 +180,7 @@ L0:
                                     MyCalc.Add_SimpleText("Based on name section is classified as H")
                                     Myct = 3
                                 End If
-                                MyCalc.Add_SimpleEqual("t", "f", Math.Round(S.tf, MyI.RoundDX), MyI.UnitD & " greater than " & Math.Round(tf0, MyI.RoundDX))
+                                MyCalc.Add_SimpleEqual("t", "f", Math.Round(S.tf, MyI.RoundDX), MyI.UnitD & " greater than " & Math.Round(tf0s, MyI.RoundDX))
                             End If
 
                         Else
@@ -191,11 +191,11 @@ L0:
                             If S.tf <= tf0s Then
                                 'Cond 1
                                 Myct = 2
-                                MyCalc.Add_SimpleEqual("t", "f", Math.Round(S.tf, MyI.RoundDX), MyI.UnitD & " smaller equal to " & Math.Round(tf0, MyI.RoundDX))
+                                MyCalc.Add_SimpleEqual("t", "f", Math.Round(S.tf, MyI.RoundDX), MyI.UnitD & " smaller equal to " & Math.Round(tf0s, MyI.RoundDX))
                             Else
                                 'Cond 2
                                 Myct = 3
-                                MyCalc.Add_SimpleEqual("t", "f", Math.Round(S.tf, MyI.RoundDX), MyI.UnitD & " greater than " & Math.Round(tf0, MyI.RoundDX))
+                                MyCalc.Add_SimpleEqual("t", "f", Math.Round(S.tf, MyI.RoundDX), MyI.UnitD & " greater than " & Math.Round(tf0s, MyI.RoundDX))
                             End If
 
                         End If
@@ -434,9 +434,9 @@ L0:
                 Case 0, 3
 
                     'eq. 6.57
-                    Dim xxx As Double = S.D / (S.D - 2 * S.k)
-                    ' For example, D = 220 and k = 10 give xxx = 1.1. With BNS = 100 that gives
-                    ' chiLT = 1 / 414.2^0.25 = 0.2217 and a lambda of 0.9 * 0.2217 * 100 = 19.95.
+                    Dim xxx As Double = S.D / S.tf
+                    ' For example, D = 220 and tf = 10 give xxx = 22. With BNS = 100 that gives
+                    ' chiLT = 1 / 2.033^0.25 = 0.8375 and a lambda of 0.9 * 0.8375 * 100 = 75.37.
                     chiLT = 1 / ((1 + 0.05 * (BNS / xxx) ^ 2) ^ 0.25)
 
                     HK2021_LamdaLT = A0 * chiLT * BNS * Math.Sqrt(FACzz)
