@@ -22,6 +22,7 @@ Partial Module MOD_SteelBeamCalculator
             Dim MaXbt As Double
             Dim TempS As String
             TempL.Mx = Mxx
+            TempL.Myy = Myy
             TempL.P = P
             TempL.Vx = Vxx
             TempL.Vy = Vyy
@@ -51,7 +52,7 @@ Partial Module MOD_SteelBeamCalculator
                     ' BEAM COLUMN FORMULA H1-1
                     Dim MyInitial As Double = ((Math.PI ^ 2) * 12 * MyS.E) / (23 * (((MyB.Kx * MyB.Lx * 12) / MyS.rX) ^ 2))  ' Calculating F'e
                     MallB = (1 - MyB.StressCheck) * MyB.Fbx * MyS.Sxx / 12 * (1 - (fa / MyInitial)) / MyB.CmX
-                    MallS = (1 - fa / (0.6 * MyS.Fy * MyS.A)) * MyB.Fbx * MyS.Sxx / 12
+                    MallS = (1 - fa / (0.6 * MyS.Fy)) * MyB.Fbx * MyS.Sxx / 12
                     Mall = Math.Min(MallS, MallB)
                 End If
             Else
@@ -76,7 +77,7 @@ Partial Module MOD_SteelBeamCalculator
                 ' reduction of MaX.
                 If P >= 0 Then ' tension
                     MyTempP = P / MyB.Pa
-                    If MyTempP >= 0.2 * MyB.Pa Then
+                    If MyTempP >= 0.2 Then
                         MaX = (1 - MyB.StressCheck) * 9 * MyB.MaX / 8
                     Else
                         MaX = (1 - MyB.StressCheck) * MyB.MaX
@@ -106,7 +107,7 @@ Partial Module MOD_SteelBeamCalculator
                 ' reduction of MaX.
                 If P >= 0 Then ' tension
                     MyTempP = P / MyB.Pa
-                    If MyTempP >= 0.2 * MyB.Pa Then
+                    If MyTempP >= 0.2 Then
                         MaX = (1 - MyB.StressCheck) * 9 * MyB.MaX / 8
                     Else
                         MaX = (1 - MyB.StressCheck) * MyB.MaX
@@ -137,7 +138,7 @@ Partial Module MOD_SteelBeamCalculator
             If MyB.StressCheck < 1 Then
                 Dim MyInitial As Double = ((Math.PI ^ 2) * 12 * MyS.E) / (23 * (((MyB.Kx * MyB.Lx * 12) / MyS.rX) ^ 2))  ' Calculating F'e
                 MallB = (1 - MyB.StressCheck) * MyB.Fbx * MyS.Sxx / 12 * (1 - fa / MyInitial) / MyB.CmX
-                MallS = (1 - fa / (0.472 * MyS.Fy * MyS.A)) * MyB.Fbx * MyS.Sxx / 12
+                MallS = (1 - fa / (0.472 * MyS.Fy)) * MyB.Fbx * MyS.Sxx / 12
                 Mall = Math.Min(MallS, MallB)
             Else
                 Mall = 0
