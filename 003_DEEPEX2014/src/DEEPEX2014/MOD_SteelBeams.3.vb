@@ -304,6 +304,7 @@ EH:
         For h = 2 To 9
             CW(h) = 50
         Next
+        myFont.Dispose()
         myFont = New Font("Times New Roman", 12, FontStyle.Underline)
         myText = "Table: Steel Design Code and Beam Factors"
         ev.Graphics.DrawString(myText, myFont, TextBrush, MyHDX, MyHDY)
@@ -322,11 +323,13 @@ EH:
             X0 = X1
             y = MyHDY
             ev.Graphics.DrawRectangle(myPen, X0, y, w, y0)
+            myFont.Dispose()
             myFont = New Font("Times New Roman", 8, FontStyle.Italic)
             ' This centres the text by assuming about 2.5 units per caption character. Data rows
             ' below use 3.
             i = CInt(X0 + w / 2 - TDATA(h, 0).Length * 2.5)
             ev.Graphics.DrawString(TDATA(h, 0), myFont, TextBrush, i, MyHDY + 10)
+            myFont.Dispose()
             myFont = New Font("Times New Roman", 8, FontStyle.Regular)
             i = CInt(X0 + w / 2 - TDATA(h, 1).Length * 2.5)
             ev.Graphics.DrawString(TDATA(h, 1), myFont, TextBrush, i, MyHDY + 25)
@@ -344,6 +347,9 @@ EH:
         ' Every column has the same height, so the last x marks the bottom of the table. For 3
         ' checks this is the original MyHDY + 25 + 40 + 60.
         PrintBeamCheckData = CInt(x)
+        myFont.Dispose()
+        myPen.Dispose()
+        TextBrush.Dispose()
 
     End Function
 
