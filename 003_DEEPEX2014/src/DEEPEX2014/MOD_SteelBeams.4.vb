@@ -63,6 +63,9 @@ Partial Module MOD_SteelBeams
                 MyTEXT(16, 1) = "(cm)" : MyTEXT(17, 1) = "(cm6)" : MyTEXT(18, 1) = "(MPa)"
         End Select
         For j = 2 To max_j + 2
+            For MyROW = 1 To 18
+                MyTEXT(MyROW, j) = " "
+            Next MyROW
             ' Type 0 and custom sections fill every column. Type 1 puts tP under the tw column and
             ' leaves bf, tf, k and Cw blank.
             If (S(j - 2).Type = 0) Or (S(j - 2).IsCustom = True) Then
@@ -119,6 +122,7 @@ Partial Module MOD_SteelBeams
         W(17) = 40
         W(16) = 30
         W(18) = 30
+        drawFont.Dispose()
         drawFont = New Font("Times New Roman", 12, FontStyle.Underline)
         MyString = MyTITL
         ev.Graphics.DrawString(MyString, drawFont, drawBrush, MyHDX, MyHDY)
@@ -133,11 +137,13 @@ Partial Module MOD_SteelBeams
             myX = MyStartX
             myY = MyHDY
             ev.Graphics.DrawRectangle(Mypen, myX, myY, myW, myH)
+            drawFont.Dispose()
             drawFont = New Font("Times New Roman", 8, FontStyle.Italic)
             ' Rough centering at about 2.5 points per character for labels and 3 for data.
             ' "Section" in the 60-wide column starts 12.5 right of the edge.
             TextX = myX + myW / 2 - MyTEXT(MyROW, 0).Length * 2.5
             ev.Graphics.DrawString(MyTEXT(MyROW, 0), drawFont, drawBrush, TextX, MyHDY + 10)
+            drawFont.Dispose()
             drawFont = New Font("Times New Roman", 8, FontStyle.Regular)
             TextX = myX + myW / 2 - MyTEXT(MyROW, 1).Length * 2.5
             ev.Graphics.DrawString(MyTEXT(MyROW, 1), drawFont, drawBrush, TextX, MyHDY + 25)
@@ -149,6 +155,9 @@ Partial Module MOD_SteelBeams
                 myY = myY + 20
             Next j
         Next MyROW
+        drawFont.Dispose()
+        Mypen.Dispose()
+        drawBrush.Dispose()
         PrintSteelBeamData = myY
     End Function
 
@@ -349,6 +358,8 @@ Partial Module MOD_SteelBeams
                     End If
                 Next
             Else
+                Min_DPTH = MyS.D - Dminus
+                Max_DPTH = MyS.D + Dplus
                 For i = 0 To MaxNs
                     If (DB_DPTH(i) >= Min_DPTH And DB_DPTH(i) <= Max_DPTH) And MySteels(i).Type = MyS.Type Then
                         If (MyC_B(i).StressCheck <= 1.0) And (MyC_B(i).StressCheck > 0) Then
@@ -417,7 +428,7 @@ Partial Module MOD_SteelBeams
                 End If
                 MyIndexMin = DB_Indices(NewSelection.MyVAL)
             Else
-                MyIndexMin = 0
+                ' The lightest passing section found above is kept.
             End If
             If (MyIndexMin < 0) Then Return False ''Dialog results was CANCEL
             ' On success both outputs are overwritten. MyB gets the checked beam data and MyS gets
