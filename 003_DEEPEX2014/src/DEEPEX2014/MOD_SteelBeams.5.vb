@@ -99,7 +99,7 @@ Partial Module MOD_SteelBeams
             Dim MyMxneeded As Double = MyL.Mx * 0.5 / (Steel(SteelMatIndex).Ft(0) * MyI.ConvE * MyI.ConvAE)
             MyMxneeded *= 1 / MyI.ConvDX
 
-            Dim LimitIndex As Integer = LB
+            Dim LimitIndex As Integer = MyBeamNumbers.Count - 1
             For B = LimitIndex To 0 Step -1
                 If MyBeamZ(B) < MyMxneeded Then
                     pass(B) = False
@@ -139,7 +139,7 @@ Partial Module MOD_SteelBeams
                         MyBARAR(PassedCount).A = SVA
                     End If
                 End If
-                MyBNAR(PassedCount) = MyBeamNumbers(PassedCount)   ' --used this for indexing MyBCAR...
+                MyBNAR(PassedCount) = MyBeamNumbers(BI)   ' --used this for indexing MyBCAR...
                 MyBARAR_Load(PassedCount).Mx = MyL.Mx
 
                 MyBARAR_Load(PassedCount).Myy = MyL.Myy
@@ -254,6 +254,8 @@ Partial Module MOD_SteelBeams
             Else
 
                 ' --find the sections with the same N and the best S
+                MyUW = MyS.D - Dminus
+                MyLW = MyS.D + Dplus
                 For B = 0 To Bn
                     If MyBeamD(B) >= MyUW And MyBeamD(B) <= MyLW And MyBARAR(B).Type = MyS.Type Then
                         If MyBARAR_Check(B).StressCheck <= 1 And MyBARAR_Check(B).StressCheck > 0 Then
@@ -481,7 +483,7 @@ Partial Module MOD_SteelBeams
                         Dim Lr As Double = (Math.Max(MyB.Lx * MyB.Kx, MyB.Ly * MyB.Ky)) / (r * MyI.ConvDX)
 
                         ' --cttes.pdf pg 2-22 wt listing written versions with kl/r max
-                        If Lr > KLR_MAX Then
+                        If Lr >= KLR_MAX Then
 
                             IsPassed = False
                         End If
@@ -659,7 +661,7 @@ Partial Module MOD_SteelBeams
                     MyBARAR_Check(D).CmX = MyB.CmX
                     MyBARAR_Check(D).CmY = MyB.CmY
 
-                    If MyB.IncludeWeight Then DL_Moments(MyBARAR_Check(D), MyS.W * MyI.ConvWLtoF * FS_DL, MyBARAR_Load(D).MxDL, MyBARAR_Load(D).MyDL)
+                    If MyB.IncludeWeight Then DL_Moments(MyBARAR_Check(D), MyBeams(D).W * MyI.ConvWLtoF * FS_DL, MyBARAR_Load(D).MxDL, MyBARAR_Load(D).MyDL)
 
                     Try
                         MyBeams(D).DES = CStr(D + 1)
@@ -727,9 +729,8 @@ Partial Module MOD_SteelBeams
             Else
 
 
-                ' Automatic selection takes index 0, the first size generated, without showing the
-                ' list.
-                LighterB = 0
+                ' Automatic selection keeps the lightest passing size found above, without showing
+                ' the list.
             End If
 
             If LighterB >= 0 Then
