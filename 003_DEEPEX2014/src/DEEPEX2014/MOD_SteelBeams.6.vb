@@ -93,6 +93,7 @@ Partial Module MOD_SteelBeams
                     If GRPDET IsNot Nothing Then GRPDET.AddPath(DPATH, False)
                     g.FillPath(MyBRUSH, DPATH)
                     g.DrawPath(MyPen, DPATH)
+                    DPATH.Dispose()
                 Else
                     'Double W
                     Dim CHANNEL_OFFSET As Double = ChannelOffset / 2 + S.bf / 2.0
@@ -163,6 +164,8 @@ Partial Module MOD_SteelBeams
                     g.FillPath(MyBRUSH, DPATH)
                     g.DrawPath(MyPen, DPATH)
                     DPATH.CloseFigure()
+                    If GRPDET IsNot Nothing Then GRPDET.AddPath(DPATH, False)
+                    DPATH.Dispose()
                     DPATH = New Drawing2D.GraphicsPath
 
 
@@ -226,6 +229,7 @@ Partial Module MOD_SteelBeams
                     g.FillPath(MyBRUSH, DPATH)
                     g.DrawPath(MyPen, DPATH)
                     If GRPDET IsNot Nothing Then GRPDET.AddPath(DPATH, False)
+                    DPATH.Dispose()
                 End If
 
             Case BeamTypes.Pipe
@@ -279,6 +283,9 @@ Partial Module MOD_SteelBeams
                 g.DrawEllipse(MyPen, X(0), Y(0), X(1), X(1))
 
                 If GRPDET IsNot Nothing Then GRPDET.AddPath(GRP, False)
+                Poly.Dispose()
+                REG.Dispose()
+                GRP.Dispose()
 
             Case BeamTypes.Tube
                 'Tube Shape 'C
@@ -400,6 +407,7 @@ Partial Module MOD_SteelBeams
                     g.DrawPath(MyPen, DPATH)
                     If GRPDET IsNot Nothing Then GRPDET.AddPath(DPATH, False)
                 End If
+                DPATH.Dispose()
 
 
             Case BeamTypes.Rect
@@ -472,6 +480,7 @@ Partial Module MOD_SteelBeams
                     Yp(i) = CInt(-Yb(i) * SCL + Yo)
                     GRP.AddLine(Xp(i - 1), Yp(i - 1), Xp(i), Yp(i))
                 Next
+                GRP.AddLine(Xp(Xp.GetUpperBound(0)), Yp(Yp.GetUpperBound(0)), Xp(0), Yp(0))
 
                 ' Excluding the inner path leaves the hollow unfilled, so only the wall band takes
                 ' FILLcol.
@@ -484,6 +493,9 @@ Partial Module MOD_SteelBeams
                 g.DrawPath(Pens.Black, DPATH)
                 g.DrawPath(Pens.Black, GRP)
                 If GRPDET IsNot Nothing Then GRPDET.AddPath(DPATH, False)
+                REG.Dispose()
+                GRP.Dispose()
+                DPATH.Dispose()
             Case BeamTypes.Angle
                 ' The angle is drawn as a solid D by bf rectangle, filled and outlined.
                 Dim Xb(3), Yb(3) As Double
@@ -523,7 +535,11 @@ Partial Module MOD_SteelBeams
                 g.FillPath(MyBRUSH, DPATH)
                 g.DrawPath(Pens.Black, DPATH)
                 If GRPDET IsNot Nothing Then GRPDET.AddPath(DPATH, False)
+                DPATH.Dispose()
         End Select
+        MyPen.Dispose()
+        MyBRUSH.Dispose()
+        MyIntBRUSH.Dispose()
 
     End Sub
     ''' <summary>
