@@ -133,7 +133,7 @@ Partial Module MOD_SteelBeams
         Steel_Ibeam_Cw = B.tf * B.bf ^ 3 * (B.D - B.tf) ^ 2 / 24
     End Function
     Public Function RectZxx(ByRef b As Double, ByRef h As Double) As Double
-        RectZxx = (b * h ^ 2 / 2)
+        RectZxx = (b * h ^ 2 / 4)
     End Function
     ''' <summary>
     ''' For example, b = 2 and h = 6 give 12.
