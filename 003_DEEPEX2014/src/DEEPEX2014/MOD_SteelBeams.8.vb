@@ -152,6 +152,7 @@ Partial Module MOD_SteelBeams
         Next
         'print table
 
+        myFont.Dispose()
         myFont = New Font("Times New Roman", 12, FontStyle.Underline)
         Dim MyText1 = "Table: Steel Design Code and Beam Factors"
         ev.Graphics.DrawString(MyText1, myFont, aBrush, MyHDX, MyHDY)
@@ -175,6 +176,7 @@ Partial Module MOD_SteelBeams
 
             ev.Graphics.DrawRectangle(myPen, X1, Y2, WidthF, heightF)
             'print Names
+            myFont.Dispose()
             myFont = New Font("Times New Roman", 8, FontStyle.Italic)
 
             ' Centring assumes about 2.5 units per character. "Design" in the 80-wide column
@@ -183,6 +185,7 @@ Partial Module MOD_SteelBeams
             ev.Graphics.DrawString(B(Ncol, 0), myFont, aBrush, MyTextWidth, MyHDY + 10)
 
             'print Units
+            myFont.Dispose()
             myFont = New Font("Times New Roman", 8, FontStyle.Regular)
             MyTextWidth = CInt(X1 + WidthF / 2 - (B(Ncol, 1).Length * 2.5))
             ev.Graphics.DrawString(B(Ncol, 1), myFont, aBrush, MyTextWidth, MyHDY + 25)
@@ -201,6 +204,10 @@ Partial Module MOD_SteelBeams
         ' Every column has the same row count, so the last Y2 is the table bottom. With 3 checks
         ' it is MyHDY + 25 + 40 + 60.
         PrintBeamCheckData = CInt(Y2)
+
+        myFont.Dispose()
+        myPen.Dispose()
+        aBrush.Dispose()
 
     End Function
 
