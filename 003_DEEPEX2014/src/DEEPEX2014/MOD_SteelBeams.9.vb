@@ -59,16 +59,16 @@ Partial Module MOD_SteelBeams
                     .Add_SimpleEqual("Pipe thickness t", "p", Math.Round(S.tP, MyI.RoundDX), MyI.UnitD)
                 Case Else
             End Select
-            .Add_SimpleEqual("Section area A", "st", Math.Round(S.A, MyI.RoundDX), MyI.UnitL)
+            .Add_SimpleEqual("Section area A", "st", Math.Round(S.A, MyI.RoundDX), MyI.UnitA)
             ' isEU switches the labels to y/z axis subscripts, with y as the strong axis. The
             ' values are the same ones used in the other branch.
             If isEU Then
                 .Add_SimpleEqual("Strong axis elastic modulus W", "el.y", Math.Round(S.Sxx, MyI.RoundSX), MyI.UnitSxx)
-                .Add_SimpleEqual("Strong axis plastic modulus W", "el.y", Math.Round(S.Zxx, MyI.RoundSX), MyI.UnitSxx)
+                .Add_SimpleEqual("Strong axis plastic modulus W", "pl.y", Math.Round(S.Zxx, MyI.RoundSX), MyI.UnitSxx)
                 .Add_SimpleEqual("Strong axis moment of inertia I", "yy", Math.Round(S.Ixx, MyI.RoundIX), MyI.UnitI)
                 .Add_SimpleEqual("Radius of gyration strong axis r", "y", Math.Round(S.rX, MyI.RoundDX), MyI.UnitD)
                 .Add_SimpleEqual("Weak axis elastic modulus W", "el.z", Math.Round(S.Syy, MyI.RoundSX), MyI.UnitSxx)
-                .Add_SimpleEqual("Weak axis plastic modulus W", "el.z", Math.Round(S.Zyy, MyI.RoundSX), MyI.UnitSxx)
+                .Add_SimpleEqual("Weak axis plastic modulus W", "pl.z", Math.Round(S.Zyy, MyI.RoundSX), MyI.UnitSxx)
                 .Add_SimpleEqual("Weak axis moment of inertia I", "zz", Math.Round(S.Iyy, MyI.RoundIX), MyI.UnitI)
                 .Add_SimpleEqual("Radius of gyration weak axis r", "z", Math.Round(S.rY, MyI.RoundDX), MyI.UnitD)
                 .Add_SimpleEqual("Torsional moment of inertia I", "T", Math.Round(S.J, MyI.RoundSX), MyI.UnitI)
@@ -257,7 +257,7 @@ Partial Module MOD_SteelBeams
             ' IsCustom is tested before Type = 1, so a custom pipe is shown with tw and flange
             ' values rather than tP. myDescribe must have an entry for every beam that takes this
             ' branch.
-            If BM(d).Type = 0 Or BM(d).IsCustom Or BM(d).Type = 2 Then
+            If BM(d).Type = 0 Or BM(d).IsCustom Or BM(d).Type = 2 Or BM(d).Type = 3 Then
                 Data(0, r) = myDescribe(d)
                 '<sec
                 Data(1, r) = BM(d).Section
@@ -425,8 +425,9 @@ Partial Module MOD_SteelBeams
         Else
             GoTo SetSection
         End If
+        SB.D = Oallb : SB.tP = Othkc
 
-' Every path ends here. Only Section is assigned, and it keeps the designation as passed rather
+' Every path ends here. Section keeps the designation as passed rather
 ' than the uppercased text.
 SetSection:
         SB.Section = PipeDesignation
