@@ -105,13 +105,13 @@ Partial Public Module MOD_SteelBeams
                 MySteel = LineInput(DBid) ' read line'
                 Dim DBreadDAT As String() = MySteel.Split(Chr(9))
 
+                Try
+
                 tDES = DBreadDAT(0)
                 DBstend = DBreadDAT(2)
                 DBunit = DBreadDAT(3)
                 DBtyp = DBreadDAT(4)
                 DBstand = CInt(DBstend)
-
-                Try
 
                     DBstand = CInt(DBstend)
                     IncludeB = False
@@ -166,7 +166,7 @@ Partial Public Module MOD_SteelBeams
 
         Finally
 
-            FileClose(1)
+            FileClose(DBid)
 
         End Try
 
@@ -214,14 +214,15 @@ Partial Public Module MOD_SteelBeams
 
             End Try
 
-            ' Retries every half second with no limit, so the call does not return until the file
-            ' opens.
+            ' Retries every half second with no limit while the file exists, so the call does not
+            ' return until the file opens.
             While (1)
 
                 Try
                     FileOpen(DBid, DBname, OpenMode.Input)
                     Exit While
                 Catch ex As Exception
+                    If Not File.Exists(DBname) Then Throw
                     wait(0.5)
                 End Try
             End While
@@ -394,7 +395,7 @@ Partial Public Module MOD_SteelBeams
         Dim l As Integer
 
         Dim tFT As Double = 1
-        ' The factor depends only on ReadMetricDB and MyU, so it is set once before the loop. A
+        ' This starting factor depends only on ReadMetricDB and MyU; each row resets it below. A
         ' metric file with MyU = 1 gives 0.3048, and an imperial file with any other MyU gives 1 /
         ' 0.3048.
         If ReadMetricDB Then
@@ -432,6 +433,7 @@ Partial Public Module MOD_SteelBeams
                     FileOpen(DBid, DBname, OpenMode.Input)
                     Exit While
                 Catch ex As Exception
+                    If Not File.Exists(DBname) Then Throw
                     wait(0.5)
                 End Try
             End While
@@ -513,7 +515,10 @@ Partial Public Module MOD_SteelBeams
                         If KLR_MAX > 0 Then
 
                             Dim pf As Double = 12
-                            If ReadMetricDB Then pf = 100
+                            If l <> 1 Then pf = 100
+                            tFT = 1
+                            If l <> 1 And MyU = 1 Then tFT = 0.3048
+                            If l = 1 And MyU <> 1 Then tFT = 1.0 / 0.3048
                             ' KL/r uses the section's rX and rY as read from the file, before any
                             ' unit conversion below. pf turns lengths into section units (12 in
                             ' per ft, 100 cm per m). E.g. Lx = 10, Kx = 1, tFT = 1, pf = 12, rX =
