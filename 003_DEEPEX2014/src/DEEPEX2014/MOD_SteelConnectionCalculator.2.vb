@@ -100,6 +100,7 @@ Partial Module MOD_SteelConnectionCalculator
                         RES.WeldsLength = RES.WeldsLength + C.Strut.T / Cos(Pi * C.StrutAngleAA * CInt(C.UseStrutAngleAA) / 180) * C.Strut.tw / C.Strut.tf
 
                         stress = StressInWelds(C.Strut.tf, RES, myL, C)
+                        If stress > fa Then GoTo WeldNotOK
                     End If
                 Case 2  'UserDefined
                     C.WeldsAreUsed = True
@@ -228,7 +229,7 @@ WeldFinal:
             DPt(2) = DPt(1)
             DPt(3) = DPt(1)
 
-            DPt(4) = LW / (2 * Bm)
+            DPt(4) = LW / 2
             DPt(5) = C.Strut.bf / (2 * Bm)
             DPt(6) = DPt(5)
             DPt(7) = DPt(4)
@@ -248,6 +249,7 @@ WeldFinal:
                 ' The flange weld length is capped to the width available, 2 * DPy.
                 RES.LweldFlange = DPy * 2
                 DPt(4) = DPy / 2
+                DPt(7) = DPy
             End If
 
             ' Side flange welds 2, 6, 8 and 12 are deselected when the flange edge passes DPy. The
@@ -273,9 +275,10 @@ WeldFinal:
             ' note is added.
             If DP(3) > DPx Then
                 RES.LweldWeb = 2 * DPx
+                DP(2) = Min(DP(2), DPx)
 
                 For i = 1 To 12 'Flanges Deselected due to weld g
-                    If i = 4 Or i = 11 Then i = i + 1
+                    If i = 4 Or i = 10 Then i = i + 1
                     If C.UseWelds(i) Then
                         RES.TextWarnings.Add("NOTE: All Flange Welds are automatically deselected.")
                         i = 12
@@ -316,13 +319,13 @@ WeldFinal:
                     If DP(6) > DPx Or DP(5) > DPx Then
                         If C.UseWelds(2) Or C.UseWelds(6) Or C.UseWelds(8) Or C.UseWelds(12) Then RES.TextWarnings.Add("NOTE: All Side Flange Welds are automatically deselected.")
                         C.SetUseWelds(2, False)
-                        C.SetUseWelds(5, False)
-                        C.SetUseWelds(9, False)
-                        C.SetUseWelds(11, False)
+                        C.SetUseWelds(6, False)
+                        C.SetUseWelds(8, False)
+                        C.SetUseWelds(12, False)
                     End If
 
                     If DP(7) > DPx Then
-                        If Not C.UseWelds(7) Or Not C.UseWelds(1) Then RES.TextWarnings.Add("NOTE: Outer Flange Welds are automatically deselected.")
+                        If C.UseWelds(7) Or C.UseWelds(1) Then RES.TextWarnings.Add("NOTE: Outer Flange Welds are automatically deselected.")
                         C.SetUseWelds(1, False)
                         C.SetUseWelds(7, False)
                     End If
@@ -424,6 +427,7 @@ WeldFinal:
             If DPt(7) > DPy Then
                 RES.LweldFlange = DPy * 2
                 DPt(4) = DPy / 2
+                DPt(7) = DPy
             End If
 
             If DPt(6) > DPy Then
@@ -444,6 +448,7 @@ WeldFinal:
 
             If DP(3) > DPx Then
                 RES.LweldWeb = 2 * DPx
+                DP(2) = Min(DP(2), DPx)
 
                 For i = 1 To 12 'Flanges Deselected due to weld g
                     If i = 4 Or i = 11 Then i = i + 1
@@ -487,13 +492,13 @@ WeldFinal:
                     If DP(6) > DPx Or DP(5) > DPx Then
                         If C.UseWelds(2) Or C.UseWelds(6) Or C.UseWelds(8) Or C.UseWelds(12) Then RES.TextWarnings.Add("NOTE: All Side Flange Welds are automatically deselected.")
                         C.SetUseWelds(2, False)
-                        C.SetUseWelds(5, False)
-                        C.SetUseWelds(9, False)
-                        C.SetUseWelds(11, False)
+                        C.SetUseWelds(6, False)
+                        C.SetUseWelds(8, False)
+                        C.SetUseWelds(12, False)
                     End If
 
                     If DP(7) > DPx Then
-                        If Not C.UseWelds(7) Or Not C.UseWelds(1) Then RES.TextWarnings.Add("NOTE: Outer Flange Welds are automatically deselected.")
+                        If C.UseWelds(7) Or C.UseWelds(1) Then RES.TextWarnings.Add("NOTE: Outer Flange Welds are automatically deselected.")
                         C.SetUseWelds(1, False)
                         C.SetUseWelds(7, False)
                     End If
