@@ -86,7 +86,7 @@ Partial Module MOD_SteelConnectionCalculator
 
                     myx(1) = 0
                     myx(2) = -C.Strut.bf / 2 / Math.Cos(C.StrutAngleBB * Math.PI / 180 * C.UseStrutAngleBB)
-                    myx(3) = -(myl(3) / 2) + (C.Strut.tw / 2) / Math.Cos(C.StrutAngleBB * Math.PI / 180 * C.UseStrutAngleBB)
+                    myx(3) = -(myl(3) / 2) - (C.Strut.tw / 2) / Math.Cos(C.StrutAngleBB * Math.PI / 180 * C.UseStrutAngleBB)
                     myx(4) = -C.Strut.tw / 2 / Math.Cos(C.StrutAngleBB * Math.PI / 180 * C.UseStrutAngleBB)
                     myx(5) = myx(3)
                     myx(6) = myx(2)
@@ -291,7 +291,7 @@ Partial Module MOD_SteelConnectionCalculator
                         Ixnew = ThinPipeSymmetricalSectorIxx(myalpha * 2, C.Strut.D / 2, C.tWelds)
                         Iynew = ThinPipeSymmetricalSectorIyy(myalpha * 2, C.Strut.D / 2, C.tWelds)
                         ox = Ixnew / (0.5 * C.Strut.D)
-                        oy = Ixnew / (0.5 * mybfstrut)
+                        oy = Iynew / (0.5 * mybfstrut)
                     End If
                     If failstrut = True Then
                         If C.UseStrutAngleAA Then 'buna strut do it again for angles that are misaligned with the beam
