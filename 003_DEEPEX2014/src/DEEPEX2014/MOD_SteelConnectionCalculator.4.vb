@@ -88,6 +88,7 @@ Partial Module MOD_SteelConnectionCalculator
                     If C.ConsiderPanelDeformation = True Then
                         ' The reduction 1.9 - 1.2 P/Py equals 1.0 at P = 0.75 Py, so K1-11 and
                         ' K1-12 meet there. For example, P/Py = 0.9 gives 0.82.
+                        If Lb = 0 Then Throw New DivideByZeroException()
                         If PrBeamFl <= (0.75 * Pyb) Then
                             PhiPv = (0.6 * Fy * Dc * twb) * (1 + (3 * bfb * tfb ^ 2) / (Lb * Dc * twb))
                             Ktype = "K1-11"
@@ -119,7 +120,7 @@ Partial Module MOD_SteelConnectionCalculator
                 ' The shear shortfall is resolved along the diagonal. For example, a 100 shortfall
                 ' at 45 degrees needs 141.4. The Max keeps the force at 0 when the resistance
                 ' exceeds the demand, and the same value is recorded for tension and compression.
-                Ectr.StiffenerForceReqT = Math.Max(0, (MyRv - PhiPv) / Math.Cos(a_theta))
+                Ectr.StiffenerForceReqT = Math.Max(0, (MyRv - PhiPv * phi) / Math.Cos(a_theta))
                 Ectr.StiffenerForceReqC = Ectr.StiffenerForceReqT
                 Return Ectr
             End Function
@@ -706,6 +707,7 @@ Partial Module MOD_SteelConnectionCalculator
                         End If
                     End If
                     If C.ConsiderPanelDeformation = True Then
+                        If Lb = 0 Then Throw New DivideByZeroException()
                         If PrBeamFl <= (0.75 * Pyb) Then
                             PhiPv = (0.6 * Fy * Dc * twb) * (1 + (3 * bfb * tfb ^ 2) / (Lb * Dc * twb))
                         Ktype = "J10-11"
@@ -736,9 +738,9 @@ Partial Module MOD_SteelConnectionCalculator
             Catch ex As Exception
                 a_theta = 45 / 180 * Math.PI
             End Try
-            ' As in the K1-9 check, the shortfall uses PhiPv before PHI is applied and is divided
+            ' As in the K1-9 check, the shortfall uses PhiPv with PHI applied and is divided
             ' by cos theta, floored at 0.
-            Ectr.StiffenerForceReqT = Math.Max(0, (MyRv - PhiPv) / Math.Cos(a_theta))
+            Ectr.StiffenerForceReqT = Math.Max(0, (MyRv - PhiPv * PHI) / Math.Cos(a_theta))
             Ectr.StiffenerForceReqC = Ectr.StiffenerForceReqT
             Return Ectr
 
