@@ -225,11 +225,11 @@ Partial Friend Module MOD_SteelConnectionCalculator
 				'---------------------------Get Maximum Stiffener Width 
 
 				For Each MyStiffEQ In RES.STIFFEQ
-					If Not MyStiffEQ.Equation > 8 Then
+					If Not MyStiffEQ.Equation > 9 Then
 						' Width is half the clear web depth whenever any equation carries a
 						' required force. It stays 0 if none does.
 						If MyStiffEQ.StiffenerForceReqT > 0 Or MyStiffEQ.StiffenerForceReqC > 0 Then Wst = Math.Max(Wst, (C.Beam.D - 2 * C.Beam.tf) / 2)
-						If MyStiffEQ.Equation = 9 Then Wst = Math.Max(Wst, C.Beam.D - 2 * C.Beam.tf)
+						If MyStiffEQ.Equation = 9 And (MyStiffEQ.StiffenerForceReqT > 0 Or MyStiffEQ.StiffenerForceReqC > 0) Then Wst = Math.Max(Wst, C.Beam.D - 2 * C.Beam.tf)
 					End If
 				Next
 				C.Stiffener.Width = Wst
@@ -378,6 +378,7 @@ Partial Friend Module MOD_SteelConnectionCalculator
 				End If
 
 				' Height is a third of the strut bearing width minus half the web.
+				If C.BasePlateExists Then bfStrut = C.Beam.bf
 				Hreq = bfStrut / 3 - C.Beam.tw / 2
 				C.Stiffener.Height = Hreq
 
@@ -393,9 +394,9 @@ Partial Friend Module MOD_SteelConnectionCalculator
 				'---------------------------Get Maximum Stiffener Width 
 
 				For Each MyStiffEQ In RES.STIFFEQ
-					If Not MyStiffEQ.Equation > 8 Then
+					If Not MyStiffEQ.Equation > 9 Then
 						If MyStiffEQ.StiffenerForceReqT > 0 Or MyStiffEQ.StiffenerForceReqC > 0 Then Wst = Math.Max(Wst, (C.Beam.D - 2 * C.Beam.tf) / 2)
-						If MyStiffEQ.Equation = 9 Then Wst = Math.Max(Wst, C.Beam.D - 2 * C.Beam.tf)
+						If MyStiffEQ.Equation = 9 And (MyStiffEQ.StiffenerForceReqT > 0 Or MyStiffEQ.StiffenerForceReqC > 0) Then Wst = Math.Max(Wst, C.Beam.D - 2 * C.Beam.tf)
 					End If
 				Next
 				C.Stiffener.Width = Wst
@@ -518,7 +519,9 @@ Partial Friend Module MOD_SteelConnectionCalculator
 				RES.StiffStageSummary.AstMin = Preq / (0.9 * MyFy)
 
 				Hreq = C.Stiffener.Height
-				' The required area is shared by two plates of the main stiffener height.
+				If Not RES.UseStiffeners Then Hreq = (C.Beam.bf - C.Beam.tw) / 2
+				' The required area is shared by two plates of the main stiffener height, or of
+				' the full flange outstand when no main stiffeners are used.
 				Tstreq = RES.StiffStageSummary.AstMin / (2 * Hreq)
 
 				Dim JJ As Integer
@@ -642,6 +645,7 @@ Partial Friend Module MOD_SteelConnectionCalculator
 
 				End If
 
+				If C.BasePlateExists Then bfStrut = C.Beam.bf
 				Hreq = bfStrut / 3 - C.Beam.tw / 2
 				C.Stiffener.Height = Hreq
 
