@@ -170,9 +170,9 @@ Partial Module MOD_SteelConnectionCalculator
                             Case 1 'auto design mode
                                 AutoDesignWeldedEndPlateLRFD(C, Mxx, Myy, MyL.Vy, MyL.Vx, MyL.P, C.BasePlate.W, C.BasePlate.B, RES, IsASD)
                             Case 2 'checking a given design
-                                ' Check mode always passes False, so a given design is checked
-                                ' with LRFD factors whatever IsASD holds.
-                                CheckEndPlateWeldLRFD(C, Mxx, Myy, MyL.Vy, MyL.Vx, MyL.P, C.BasePlate.W, C.BasePlate.B, C.BasePlate.T, C.BasePlate.WeldSize, RES, False)
+                                ' Check mode passes IsASD, so a given design is checked with the
+                                ' same factors as auto design.
+                                CheckEndPlateWeldLRFD(C, Mxx, Myy, MyL.Vy, MyL.Vx, MyL.P, C.BasePlate.W, C.BasePlate.B, C.BasePlate.T, C.BasePlate.WeldSize, RES, IsASD)
                         End Select
                     End If
                     'BOLTED END PLATE CONNECTION
@@ -199,8 +199,8 @@ Partial Module MOD_SteelConnectionCalculator
         End Sub
         ''' <summary>
         ''' Searches weld size first, then plate thickness, leaving the result in C.BasePlate and
-        ''' one summary in RES.TextWarnings. The checks use MyW and MyB as passed in, taken before
-        ''' EndPlateSizeLimits may enlarge C.BasePlate.W and B.
+        ''' one summary in RES.TextWarnings. The checks use C.BasePlate.W and B after
+        ''' EndPlateSizeLimits may enlarge them.
         ''' </summary>
         Sub AutoDesignWeldedEndPlateASD(ByRef C As SteelConnection, ByVal MyMxx As Double, ByVal MyMyy As Double, ByVal MyVyy As Double, ByVal MyVxx As Double, ByVal MyP As Double, ByVal MyW As Double, ByVal MyB As Double, ByRef RES As SteelConnectionResults)
             Dim Tweld As Double, Tplate As Double
@@ -210,6 +210,8 @@ Partial Module MOD_SteelConnectionCalculator
 
             'COMPUTE MAX AND MIN PLATE SIZES
             EndPlateSizeLimits(C)
+            MyW = C.BasePlate.W
+            MyB = C.BasePlate.B
 
             'CYCLE THROUGH VARIOUS WELD SIZES UNTIL THE END PLATE WELD SIZE PASSES THE DESIGN.
             'THEN CYCLE THROUGH VARIOUS END PLATE THICKNESSES UNTIL ONE OF THEM PASSES.
@@ -228,6 +230,7 @@ Partial Module MOD_SteelConnectionCalculator
                 ' stresses belong to the last one.
                 CheckEndPlateWeldASD(C, MyMxx, MyMyy, MyVyy, MyVxx, MyP, MyW, MyB, Tplate, Tweld, RES)
                 If C.BasePlate.WeldsOK Then
+                    C.BasePlate.WeldSize = Tweld
                     t1 = "NOTE: AutoDesign End Plate Welds Adequate. Current End Plate Weld Size=" & CStr(Math.Round(C.BasePlate.WeldSize, 3)) & " in."
                     t1 = t1 & ControlChars.NewLine
                     ' Setting k past the upper bound ends the loop after this pass, so the first
@@ -286,6 +289,7 @@ Partial Module MOD_SteelConnectionCalculator
                 ' ones.
                 CheckEndPlateWeldLRFD(C, MyMxx, MyMyy, MyVyy, MyVxx, MyP, MyW, MyB, Tplate, Tweld, RES, IsASD)
                 If C.BasePlate.WeldsOK Then
+                    C.BasePlate.WeldSize = Tweld
                     t1a = "NOTE: AutoDesign End Plate Welds Adequate. Current End Plate Weld Size=" & CStr(Math.Round(C.BasePlate.WeldSize, 3)) & " in."
                     k = 10
                 Else
@@ -362,9 +366,9 @@ Partial Module MOD_SteelConnectionCalculator
             Dim fb, fv_Weld, fb_Weld, StressWeld As Double
             Dim fb_Plate As Double
 
-            Dim myWW As Double = MyW
-            ' With several beams the limit covers all flanges and the clear gaps come off W.
-            ' Example: 3 beams with 2 in gaps reduce W by 4 in.
+            Dim myWW As Double = MyB
+            ' With several beams the limit covers all flanges and the clear gaps come off B,
+            ' which goes into Sxx. Example: 3 beams with 2 in gaps reduce B by 4 in.
             If C.UseMultipleBeams Then
                 Tf = C.Beam.bf * C.nBeams
                 myWW = myWW - (C.nBeams - 1) * C.ClearBetweenBeams
@@ -400,9 +404,9 @@ Partial Module MOD_SteelConnectionCalculator
             fv1 = FshearPlateWeld(MyVxx, MyVyy, MyW, MyB, Tf, MyTweld)
             'comput the axial stress in the welds
             If MyP < 0.0 Then
-                ' Only a negative P adds to the weld stress, as its magnitude; zero or positive P
-                ' adds nothing.
-                Mb = Math.Abs(MyP)
+                ' Only a negative P adds to the weld stress, as its magnitude over the weld area;
+                ' zero or positive P adds nothing.
+                Mb = Math.Abs(MyP) / ((Min(MyB, Tf) + MyW) * 2 * MyTweld)
             Else
                 Mb = 0.0
             End If
@@ -472,7 +476,7 @@ Partial Module MOD_SteelConnectionCalculator
             Dim fb, fv_Weld, fb_Weld, StressWeld As Double
             Dim fb_Plate As Double
             Dim myBB As Double = MyB
-            ' Unlike the ASD check, the clear gaps come off B, and the reduced B goes into Sxx.
+            ' As in the ASD check, the clear gaps come off B, and the reduced B goes into Sxx.
             If C.UseMultipleBeams Then
                 Tf = C.Beam.bf * C.nBeams
                 myBB = myBB - (C.nBeams - 1) * C.ClearBetweenBeams
@@ -572,10 +576,10 @@ Partial Module MOD_SteelConnectionCalculator
             Dim MyBB As Double
             'TAKE EXTERNAL MOMENTS ABOUT EACH WELD GROUP PERPENDICULAR TO THE BEAM WEB
             MyBB = Min(MyB, MyBlimit)
-            ' Two lines of length W about their own centroid plus two lines of length W at W/2 by
-            ' parallel axis, divided by W/2. Example: W = 14, weld 0.25 gives 457.4 / 7 = 65.3
-            ' in^3.
-            f1 = ((1 / 12 * MyTweld * MyW ^ 3) * 2 + (1 / 12 * MyW * MyTweld ^ 3 + (MyW / 2) ^ 2 * MyW * MyTweld) * 2)
+            ' Two lines of length W about their own centroid plus two lines of the clamped length B
+            ' at W/2 by parallel axis, divided by W/2. Example: W = B = 14, weld 0.25 gives 457.4 /
+            ' 7 = 65.3 in^3.
+            f1 = ((1 / 12 * MyTweld * MyW ^ 3) * 2 + (1 / 12 * MyBB * MyTweld ^ 3 + (MyW / 2) ^ 2 * MyBB * MyTweld) * 2)
             f1 = f1 / (MyW / 2)
             Return f1
         End Function
