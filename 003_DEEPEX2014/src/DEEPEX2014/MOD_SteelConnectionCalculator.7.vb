@@ -72,8 +72,8 @@ Partial Module MOD_SteelConnectionCalculator
             ' none passes, MyBoltD stays at 1.5 and the warning text is kept.
             For k = 0 To 7
                 MyBoltD = 0.625 + k * 0.125
-                Check4TensionBasePlateBoltsASD(C, MyBoltD, MyBoltType, MyWBoff, MyBBoff, MyW, MyB, MyT, MyPlateFy, MyBf1, MyD1, MyTf1, MyBf1, MyTw1, MyTweld, MyMxx, MyMyy, MyVxx, MyVyy, MyP, RES)
-                If C.BasePlate.OK = True Then
+                Check4TensionBasePlateBoltsASD(C, MyBoltD, MyBoltType, MyWBoff, MyBBoff, MyW, MyB, MyT, MyPlateFy, MyBlimit, MyD1, MyTf1, MyBf1, MyTw1, MyTweld, MyMxx, MyMyy, MyVxx, MyVyy, MyP, RES)
+                If RES.BasePlateRes.BoltShearStress <= RES.BasePlateRes.BoltShearStressMax AndAlso RES.BasePlateRes.BoltTensionStress <= RES.BasePlateRes.BoltTensionStressMax Then
                     MyTextBolts = "NOTE: Autodesign for Base Plate Bolts converged. Bolts " & MyTextBoltType & ",Diameter= " & MyBoltD & " in. "
                     MyTextBolts = MyTextBolts & vbCrLf
                     k = 8
@@ -87,7 +87,7 @@ Partial Module MOD_SteelConnectionCalculator
             ' above. Setting k = 9 ends the loop. If none passes, MyT stays at 2.5.
             For k = 0 To 8
                 MyT = 0.5 + 0.25 * k
-                Check4TensionBasePlateBoltsASD(C, MyBoltD, MyBoltType, MyWBoff, MyBBoff, MyW, MyB, MyT, MyPlateFy, MyBf1, MyD1, MyTf1, MyBf1, MyTw1, MyTweld, MyMxx, MyMyy, MyVxx, MyVyy, MyP, RES)
+                Check4TensionBasePlateBoltsASD(C, MyBoltD, MyBoltType, MyWBoff, MyBBoff, MyW, MyB, MyT, MyPlateFy, MyBlimit, MyD1, MyTf1, MyBf1, MyTw1, MyTweld, MyMxx, MyMyy, MyVxx, MyVyy, MyP, RES)
                 If C.BasePlate.OK = True Then
                     MyTextBasePlateThickness = "NOTE: Autodesign for Baseplate Thickness Converged. Plate Thickness=" & MyT & " in."
                     MyTextBasePlateThickness = MyTextBasePlateThickness & vbCrLf
@@ -121,7 +121,7 @@ Partial Module MOD_SteelConnectionCalculator
                 ' 0.25 in.
                 For k = 0 To 8
                     MyT += 0.25
-                    Check4TensionBasePlateBoltsASD(C, MyBoltD, MyBoltType, MyWBoff, MyBBoff, MyW, MyB, MyT, MyPlateFy, MyBf1, MyD1, MyTf1, MyBf1, MyTw1, MyTweld, MyMxx, MyMyy, MyVxx, MyVyy, MyP, RES)
+                    Check4TensionBasePlateBoltsASD(C, MyBoltD, MyBoltType, MyWBoff, MyBBoff, MyW, MyB, MyT, MyPlateFy, MyBlimit, MyD1, MyTf1, MyBf1, MyTw1, MyTweld, MyMxx, MyMyy, MyVxx, MyVyy, MyP, RES)
                     If C.BasePlate.ShearOK = True Then
                         MyTextShear = ""
                         k = 9
@@ -137,7 +137,7 @@ Partial Module MOD_SteelConnectionCalculator
             RES.TextWarnings.Add(MyTextBolts)
             ' Runs once more with the final sizes so that RES holds their results. Every trial
             ' call has also appended its notes to RES.TextWarnings, which is never cleared here.
-            Check4TensionBasePlateBoltsASD(C, MyBoltD, MyBoltType, MyWBoff, MyBBoff, MyW, MyB, MyT, MyPlateFy, MyBf1, MyD1, MyTf1, MyBf1, MyTw1, MyTweld, MyMxx, MyMyy, MyVxx, MyVyy, MyP, RES)
+            Check4TensionBasePlateBoltsASD(C, MyBoltD, MyBoltType, MyWBoff, MyBBoff, MyW, MyB, MyT, MyPlateFy, MyBlimit, MyD1, MyTf1, MyBf1, MyTw1, MyTweld, MyMxx, MyMyy, MyVxx, MyVyy, MyP, RES)
             RES.Nbear = MyTf1 + MyT
         End Sub
 
@@ -246,7 +246,6 @@ Partial Module MOD_SteelConnectionCalculator
                 RES.TextWarnings.Add("WARNING: Existing Welds: " & Round(C.tWelds, 4) & " in from Strut to End Plate must develop at least 60% of Web Strength. Min weld size= " & Round(Tmax, 3) & " in.")
             End If
             RES.TweldsMin = Max(RES.TweldsMin, Tmax)
-            RES.TweldsMin = Tmax
 
             '' CHECK PLATE SHEAR Page 485.
             Dim MyResY As Double
@@ -277,14 +276,13 @@ Partial Module MOD_SteelConnectionCalculator
             MySigmaBoltShear = (MyVxx ^ 2 + MyVyy ^ 2) ^ 0.5 / 8
             RES.BasePlateRes.BoltBearing = MySigmaBoltShear
             RES.BasePlateRes.BoltBearingMax = MyResX
-            ' This overwrites the ShearOK set by the plate shear check above. After the call,
-            ' ShearOK reports the bolt bearing result.
+            ' A bearing failure clears the ShearOK set by the plate shear check above. After the
+            ' call, ShearOK reports both the plate shear and the bolt bearing results.
             If MyResX < MySigmaBoltShear Then
                 RES.TextWarnings.Add("WARNING: End Plate Not Good. Extreme Bearing Force from Bolts= " & Round(MySigmaBoltShear, 2) & " k/ Bolt > Allowable Bear = " & Round(MyResX, 2) & " k/ Bolt.")
                 C.BasePlate.ShearOK = False
             Else
                 RES.TextWarnings.Add("NOTE: Extreme Bearing Force at End Plate from Bolts= " & Round(MySigmaBoltShear, 2) & " k/ Bolt <= Allowable Bear = " & Round(MyResX, 2) & " k/ Bolt.")
-                C.BasePlate.ShearOK = True
             End If
 
         End Sub
@@ -433,10 +431,10 @@ Partial Module MOD_SteelConnectionCalculator
                     ' Subtracting I (or j) hole diameters and adding back half a hole deducts I -
                     ' 0.5 holes along each path.
                     a = MyT * MyPlateFu * (Alpha * (MyEndDistance(I, j) - MyBoltD * I + MyBoltD / 2 + Beta) + Beta * (MyLp(I, j) - MyBoltD * j + MyBoltD / 2)) / (I * j)
+                    If a < MyTTBoltsMin Then
+                        MyTTBoltsMin = a
+                    End If
                 Next j
-                If a < MyTTBoltsMin Then
-                    MyTTBoltsMin = a
-                End If
             Next I
 
             ' The net-width limits apply only along a direction that carries force. With both
@@ -512,8 +510,8 @@ Partial Module MOD_SteelConnectionCalculator
             MyT = 0.5
             For k = 0 To 7
                 MyBoltD = 0.625 + k * 0.125
-                Check8TensionBasePlateBoltsASD(C, MyBoltD, MyBoltType, MyWBoff, MyBBoff, MyW, MyB, MyT, MyPlateFy, MyBf1, MyD1, MyTf1, MyBf1, MyTw1, MyTweld, MyMxx, MyMyy, MyVxx, MyVyy, MyP, RES)
-                If C.BasePlate.OK = True Then
+                Check8TensionBasePlateBoltsASD(C, MyBoltD, MyBoltType, MyWBoff, MyBBoff, MyW, MyB, MyT, MyPlateFy, MyBlimit, MyD1, MyTf1, MyBf1, MyTw1, MyTweld, MyMxx, MyMyy, MyVxx, MyVyy, MyP, RES)
+                If RES.BasePlateRes.BoltShearStress <= RES.BasePlateRes.BoltShearStressMax AndAlso RES.BasePlateRes.BoltTensionStress <= RES.BasePlateRes.BoltTensionStressMax Then
                     MyTextBolts = "NOTE: Autodesign for Base Plate Bolts converged. Bolts " & MyTextBoltType & ",Diameter= " & MyBoltD & " in. "
                     MyTextBolts = MyTextBolts & vbCrLf
                     k = 8
@@ -529,7 +527,7 @@ Partial Module MOD_SteelConnectionCalculator
             For k = 0 To 10
                 'Loop to check thickness
                 MyT = 0.5 + 0.25 * k
-                Check8TensionBasePlateBoltsASD(C, MyBoltD, MyBoltType, MyWBoff, MyBBoff, MyW, MyB, MyT, MyPlateFy, MyBf1, MyD1, MyTf1, MyBf1, MyTw1, MyTweld, MyMxx, MyMyy, MyVxx, MyVyy, MyP, RES)
+                Check8TensionBasePlateBoltsASD(C, MyBoltD, MyBoltType, MyWBoff, MyBBoff, MyW, MyB, MyT, MyPlateFy, MyBlimit, MyD1, MyTf1, MyBf1, MyTw1, MyTweld, MyMxx, MyMyy, MyVxx, MyVyy, MyP, RES)
                 If C.BasePlate.OK = True Then
                     MyTextBasePlateThickness = "NOTE: Autodesign for Baseplate Thickness Converged. Plate Thickness=" & MyT & " in."
                     MyTextBasePlateThickness = MyTextBasePlateThickness & vbCrLf
@@ -555,7 +553,7 @@ Partial Module MOD_SteelConnectionCalculator
             If C.BasePlate.ShearOK = False Then
                 For k = 0 To 8
                     MyT += 0.25
-                    Check8TensionBasePlateBoltsASD(C, MyBoltD, MyBoltType, MyWBoff, MyBBoff, MyW, MyB, MyT, MyPlateFy, MyBf1, MyD1, MyTf1, MyBf1, MyTw1, MyTweld, MyMxx, MyMyy, MyVxx, MyVyy, MyP, RES)
+                    Check8TensionBasePlateBoltsASD(C, MyBoltD, MyBoltType, MyWBoff, MyBBoff, MyW, MyB, MyT, MyPlateFy, MyBlimit, MyD1, MyTf1, MyBf1, MyTw1, MyTweld, MyMxx, MyMyy, MyVxx, MyVyy, MyP, RES)
                     If C.BasePlate.ShearOK = True Then
                         MyTextShear = ""
                         k = 9
@@ -565,13 +563,13 @@ Partial Module MOD_SteelConnectionCalculator
                 Next k
             End If
 
-            MyTextBolts = MyTextBolts & MyTextBasePlateThickness
+            MyTextBolts = MyTextBolts & MyTextBasePlateThickness & MyTextBoltType & MyTextShear
 
             RES.TextWarnings.Add(MyTextBolts)
             C.BasePlate.T = MyT
             C.BasePlate.BoltD = MyBoltD
             ' Final run so that RES holds the results for the chosen sizes.
-            Check8TensionBasePlateBoltsASD(C, MyBoltD, MyBoltType, MyWBoff, MyBBoff, MyW, MyB, MyT, MyPlateFy, MyBf1, MyD1, MyTf1, MyBf1, MyTw1, MyTweld, MyMxx, MyMyy, MyVxx, MyVyy, MyP, RES)
+            Check8TensionBasePlateBoltsASD(C, MyBoltD, MyBoltType, MyWBoff, MyBBoff, MyW, MyB, MyT, MyPlateFy, MyBlimit, MyD1, MyTf1, MyBf1, MyTw1, MyTweld, MyMxx, MyMyy, MyVxx, MyVyy, MyP, RES)
             RES.Nbear = MyTf1 + MyT
         End Sub
 
