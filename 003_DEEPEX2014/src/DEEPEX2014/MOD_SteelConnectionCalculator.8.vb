@@ -172,14 +172,13 @@ Partial Module MOD_SteelConnectionCalculator
             RES.BasePlateRes.BoltBearing = fb1
             RES.BasePlateRes.BoltBearingMax = A2
 
-            ' This overwrites ShearOK from the plate shear check above, so the final ShearOK
-            ' reflects the bearing check alone.
+            ' A bearing failure clears ShearOK from the plate shear check above, so the final
+            ' ShearOK reflects both checks.
             If A2 < fb1 Then
                 RES.TextWarnings.Add("WARNING: End Plate Not Good. Extreme Bearing Force from Bolts= " & Math.Round(fb1, 2) & " k/ Bolt > Allowable Bear = " & Math.Round(A2, 2) & " k/ Bolt.")
                 C.BasePlate.ShearOK = False
             Else
                 RES.TextWarnings.Add("NOTE: Extreme Bearing Force at End Plate from Bolts= " & Math.Round(fb1, 2) & " k/ Bolt <= Allowable Bear = " & Math.Round(A2, 2) & " k/ Bolt.")
-                C.BasePlate.ShearOK = True
             End If
 
 
@@ -251,10 +250,10 @@ Partial Module MOD_SteelConnectionCalculator
             For j = 1 To 8
                 For k = 1 To 2
                     AnetT = MyT * MyPlateFu * (Mxyy * (aplate(j, k) - MyBoltD * j + MyBoltD / 2 + Mxxx) + Mxxx * (aweb(j, k) - MyBoltD * k + MyBoltD / 2)) / (j * k)
+                    If AnetT < netshearp Then
+                        netshearp = AnetT
+                    End If
                 Next
-                If AnetT < netshearp Then
-                    netshearp = AnetT
-                End If
             Next
             ' With no shear in either direction none of these caps apply.
             If Rx > 0 And Ry = 0 Then netshearp = Min(netshearp, Rnp)
@@ -301,8 +300,8 @@ Partial Module MOD_SteelConnectionCalculator
             ' at 1.5 in and the warning stays.
             For i = 0 To 6
                 MyBoltDi = 0.75 + i * 0.125
-                Check4TensionBasePlateBoltsASD(C, MyBoltDi, MyBoltType, MyWBoff, MyBBoff, MyW, MyB, MyT, MyPlateFy, MyBf1, MyD1, MyTf1, MyBf1, MyTw1, MyTweld, MyMxx, MyMyy, MyVxx, MyVyy, MyP, RES)
-                If C.BasePlate.OK Then
+                Check4TensionBasePlateBoltsLRFD(C, MyBoltDi, MyBoltType, MyWBoff, MyBBoff, MyW, MyB, MyT, MyPlateFy, MyBlimit, MyD1, MyTf1, MyBf1, MyTw1, MyTweld, MyMxx, MyMyy, MyVxx, MyVyy, MyP, MyStrutFy, RES)
+                If RES.BasePlateRes.BoltShearStress <= RES.BasePlateRes.BoltShearStressMax AndAlso RES.BasePlateRes.BoltTensionStress <= RES.BasePlateRes.BoltTensionStressMax Then
                     TT = "NOTE: Autodesign for Base Plate Bolts converged. Bolts " & TKS & ",Diameter= " & MyBoltDi & " in. "
                     TT += vbCrLf
                     ' Setting i past the upper bound ends the For loop after this pass.
@@ -317,7 +316,7 @@ Partial Module MOD_SteelConnectionCalculator
             ' in.
             For i = 0 To 8
                 MyT = 0.5 + 0.25 * i
-                Check4TensionBasePlateBoltsASD(C, MyBoltDi, MyBoltType, MyWBoff, MyBBoff, MyW, MyB, MyT, MyPlateFy, MyBf1, MyD1, MyTf1, MyBf1, MyTw1, MyTweld, MyMxx, MyMyy, MyVxx, MyVyy, MyP, RES)
+                Check4TensionBasePlateBoltsLRFD(C, MyBoltDi, MyBoltType, MyWBoff, MyBBoff, MyW, MyB, MyT, MyPlateFy, MyBlimit, MyD1, MyTf1, MyBf1, MyTw1, MyTweld, MyMxx, MyMyy, MyVxx, MyVyy, MyP, MyStrutFy, RES)
                 If C.BasePlate.OK Then
                     TKT = "NOTE: Autodesign for Baseplate Thickness Converged. Plate Thickness=" & MyT & " in."
                     TKT += vbCrLf
@@ -346,7 +345,7 @@ Partial Module MOD_SteelConnectionCalculator
                 ' in more.
                 For i = 0 To 8
                     MyT += 0.25
-                    Check4TensionBasePlateBoltsASD(C, MyBoltDi, MyBoltType, MyWBoff, MyBBoff, MyW, MyB, MyT, MyPlateFy, MyBf1, MyD1, MyTf1, MyBf1, MyTw1, MyTweld, MyMxx, MyMyy, MyVxx, MyVyy, MyP, RES)
+                    Check4TensionBasePlateBoltsLRFD(C, MyBoltDi, MyBoltType, MyWBoff, MyBBoff, MyW, MyB, MyT, MyPlateFy, MyBlimit, MyD1, MyTf1, MyBf1, MyTw1, MyTweld, MyMxx, MyMyy, MyVxx, MyVyy, MyP, MyStrutFy, RES)
                     If C.BasePlate.ShearOK Then
                         TB = ""
                         i = 9
@@ -360,7 +359,7 @@ Partial Module MOD_SteelConnectionCalculator
             T += TT + TKT + TKS + TB
             RES.TextWarnings.Add(T)
             ' re-run to right values
-            Check4TensionBasePlateBoltsASD(C, MyBoltDi, MyBoltType, MyWBoff, MyBBoff, MyW, MyB, MyT, MyPlateFy, MyBf1, MyD1, MyTf1, MyBf1, MyTw1, MyTweld, MyMxx, MyMyy, MyVxx, MyVyy, MyP, RES)
+            Check4TensionBasePlateBoltsLRFD(C, MyBoltDi, MyBoltType, MyWBoff, MyBBoff, MyW, MyB, MyT, MyPlateFy, MyBlimit, MyD1, MyTf1, MyBf1, MyTw1, MyTweld, MyMxx, MyMyy, MyVxx, MyVyy, MyP, MyStrutFy, RES)
             ' Bearing length is the flange thickness plus the plate thickness.
             RES.Nbear = MyTf1 + MyT
 
@@ -393,9 +392,6 @@ Partial Module MOD_SteelConnectionCalculator
             Dim Rfwd As Double
             Dim DBolt As Double = MyBoltD
             'warnings check
-            If EE > Min(MyBf1, MyBlimit) Then
-                RES.TextWarnings.Add("WARNING: Center Of Base Plate Bolts (gage)= " & Math.Round(EE, 2) & " in is greater than Strut flange landing width = " & Min(MyBf1, MyBlimit) & " in.")
-            End If
 
             ' Warning only; the check still runs with any diameter.
             If DBolt < 0.75 Or DBolt > 1.5 Then
@@ -407,6 +403,9 @@ Partial Module MOD_SteelConnectionCalculator
             EE = MyBBoff / 2
             B_Renamed = Min(MyBlimit, MyBf1) / 3 'distance from center of bolts to web
             EE = B_Renamed + EE
+            If EE > Min(MyBf1, MyBlimit) Then
+                RES.TextWarnings.Add("WARNING: Center Of Base Plate Bolts (gage)= " & Math.Round(EE, 2) & " in is greater than Strut flange landing width = " & Min(MyBf1, MyBlimit) & " in.")
+            End If
             DD = DD / 2 + Abs(MyMyy) * 12 / EE / 2
             If MyP < 0 Then
                 DD += Abs(MyP) / 2
@@ -474,8 +473,8 @@ Partial Module MOD_SteelConnectionCalculator
             If (C.tWelds < Tweldsa) Then
                 RES.TextWarnings.Add("WARNING: Existing Welds: " & Math.Round(C.tWelds, 4) & " in from Strut to End Plate must develop at least 60% of Web Strength. Min weld size= " & Tweldsa & " in.")
             End If
-            ' Assigned, not maxed, so it replaces any larger minimum from earlier checks.
-            RES.TweldsMin = Tweldsa
+            ' Keeps the largest minimum found across checks.
+            RES.TweldsMin = Max(RES.TweldsMin, Tweldsa)
 
             V2 = ((MyVxx) ^ 2 + (MyVyy) ^ 2) ^ 0.5
             Rfwd = RshearEndPlate4TBoltLRFD(MyB, MyW, MyT, MyBoltD, 0.0625, MyWBoff, MyBBoff, MyPlateFy, C.BasePlate.Fu, MyD1, MyTf1, MyVxx, MyVyy)
@@ -505,7 +504,6 @@ Partial Module MOD_SteelConnectionCalculator
                 C.BasePlate.ShearOK = False
             Else
                 RES.TextWarnings.Add("NOTE: Extreme Bearing Force at End Plate from Bolts= " & Math.Round(fb1, 2) & " k/ Bolt >= Allowable Bear = " & Math.Round(A2, 2) & " k/ Bolt.")
-                C.BasePlate.ShearOK = True
             End If
 
 
