@@ -38,10 +38,12 @@ Partial Module MOD_SteelConnectionCalculator
                     Fsu = MyBolt.Ast 'So we have the shear stress in the bolt -> now look at tension stress
                     ' Units are converted only on BoltT, so MyBolt keeps the project units.
                     BoltT = MyBolt.Clone()
+                    Bolt_Stress = Fvu
                     If MyI.UnitSystem > 1 Then
                         BoltT.ModifyUnits(DetermineUnitConvertor(MyI.UnitSystem, 1), False)
+                        Bolt_Stress = ForceV * UnitConvert(MyI.UnitSystem - 1).F / UnitConvert(0).F / BoltT.Ast
                     End If
-                    ftu = MyBolt.FTensionBoltASD(BoltT.ASTM_Type, Bolt_Stress) * MyBolt.Ast
+                    ftu = BoltT.FTensionBoltASD(BoltT.ASTM_Type, Bolt_Stress) * BoltT.Ast
 
                     If MyI.UnitSystem > 1 Then
                         ' Rescales the capacity by the ratio of force factors to match the
