@@ -172,7 +172,7 @@ Partial Module MOD_SteelConnectionCalculator
                             Dim A2 As Double
                             Dim I2 As Double
 
-                            A2 = 4 * (bfEff - bfB) * (DEff ^ 3 - Dw ^ 3)
+                            A2 = (bfEff - bfB) * (DEff ^ 3 - Dw ^ 3) / 12
                             IxSt = IxSt - A2
 
                             I2 = 2 * tfEff * (bfEff ^ 3 - bfB ^ 3) / 12
@@ -282,7 +282,7 @@ Partial Module MOD_SteelConnectionCalculator
                             Dim A2 As Double
                             Dim I2 As Double
 
-                            A2 = 4 * (bfEff - bfB) * (DEff ^ 3 - Dw ^ 3)
+                            A2 = (bfEff - bfB) * (DEff ^ 3 - Dw ^ 3) / 12
                             IxSt = IxSt - A2
 
                             I2 = 2 * tfEff * (bfEff ^ 3 - bfB ^ 3) / 12
@@ -735,10 +735,10 @@ Partial Module MOD_SteelConnectionCalculator
 
             If cL < C.Beam.bf / 2 Then
 
-                PbfarmOnFirstL = (MyL.P / RES.StrutAef + Math.Abs(My) * cz / Ix + MyyMult * Math.Abs(M) * cx / Iz)
+                PbfarmOnFirstL = (MyL.P / RES.StrutAef + Math.Abs(My) * cz / Iz + MyyMult * Math.Abs(M) * cx / Ix)
                 PbfarmOnFirstR = (MyL.P / RES.StrutAef)
                 PbfarmOnFirstSL = (MyL.P / RES.StrutAef)
-                PbfarmOnFirstSR = (MyL.P / RES.StrutAef + Math.Abs(My) * cL / Ix + MyyMult * Math.Abs(M) * cx / Iz)
+                PbfarmOnFirstSR = (MyL.P / RES.StrutAef + Math.Abs(My) * cL / Iz + MyyMult * Math.Abs(M) * cx / Ix)
 
                 PfirstL = (PbfarmOnFirstL + PbfarmOnFirstR + PbfarmOnFirstSL + PbfarmOnFirstSR) / 4 * (C.Strut.tf / Math.Cos(Alpha)) * cx
 
