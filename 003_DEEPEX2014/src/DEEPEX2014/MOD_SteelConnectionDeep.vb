@@ -39,13 +39,13 @@ Public Module MOD_SteelConnectionDeep
             For Each w As Xml.XmlNode In wl
                 Select Case w.LocalName
                     Case "MinStrutWeldSizeInches"
-                        ' InnerText is converted with the current culture, the same culture used
-                        ' when SaveToXML turned the Double into text.
-                        MinStrutWeldSizeInches = w.InnerText
+                        ' InnerText may carry either a comma or a point as the decimal separator,
+                        ' depending on the culture used when SaveToXML turned the Double into text.
+                        MinStrutWeldSizeInches = Double.Parse(w.InnerText.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture)
                     Case "MinConnectorWeldSizeInches"
-                        MinConnectorWeldSizeInches = w.InnerText
+                        MinConnectorWeldSizeInches = Double.Parse(w.InnerText.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture)
                     Case "MinBasePlateWeldSizeInches"
-                        MinBasePlateWeldSizeInches = w.InnerText
+                        MinBasePlateWeldSizeInches = Double.Parse(w.InnerText.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture)
                 End Select
             Next
         End Sub
@@ -656,11 +656,11 @@ Public Module MOD_SteelConnectionDeep
                 SCON.nBeams = P3.WaleSections(W.WL_Index).nBeams
                 SCON.ClearBetweenBeams = P3.WaleSections(W.WL_Index).Cclear
             End If
-            SCON.Strut = P3.Struts(S3.SP_Index).BM
+            SCON.Strut = MyStrutProps.BM
 
             ' A type 0 strut section skips the connector choice, so CheckStub stays False and no
             ' stub checks run.
-            Select Case P3.Struts(S3.SP_Index).BM.Type
+            Select Case MyStrutProps.BM.Type
                 Case 0
                     GoTo DONESTUBTYPE
             End Select
@@ -717,7 +717,7 @@ DONESTUBTYPE:
             CCON.WeldDesignMode = SteelConnectionCalculator.Resistance_Design_Mode.Variable_Leg
             CCON.DesignCode = CodeIndex
             RES.RES.F_Normal = P.P
-            RES.RES.Vx = P.Vx * FS
+            RES.RES.Vx = P.Vx
             RES.RES.Vy = P.Vy * FS
             RES.RES.P_axial = Pax * FS
             RES.RES.FS_LOADS = FS
@@ -886,7 +886,7 @@ DONESTUBTYPE:
             CCON.WeldDesignMode = SteelConnectionCalculator.Resistance_Design_Mode.Variable_Leg
             CCON.DesignCode = CodeIndex
             RES.RES.F_Normal = P.P
-            RES.RES.Vx = P.Vx * FS
+            RES.RES.Vx = P.Vx
             RES.RES.Vy = P.Vy * FS
             RES.RES.P_axial = Pax * FS
             RES.RES.FS_LOADS = FS
@@ -917,7 +917,7 @@ DONESTUBTYPE:
         End Sub
 
         Public Shared Function OptimizeStubConnectorWeld(ByRef CI As SteelConnectionInstance, ByRef MyI As ProjectInformation) As Double
-            Dim t1 As Double = MinStrutWeldSizeInches 'minimum weld
+            Dim t1 As Double = MinConnectorWeldSizeInches 'minimum weld
             Dim t2 As Double = 0.75
             Dim Mystep As Double = 0.0625
             Dim tConnectorBEST As Double = CI.ConnectorWeld
@@ -935,7 +935,7 @@ DONESTUBTYPE:
                     ' with a ratio of 1.3 needs 0.325 in.
                     Dim CheckPreviousBestValue As Double = tConnectorBEST * CI.ConnectorWeldStressCheckMax
 
-                    ' Candidates run from MinStrutWeldSizeInches to 0.75 in 1/16 steps, all exact
+                    ' Candidates run from MinConnectorWeldSizeInches to 0.75 in 1/16 steps, all exact
                     ' in binary, and the first one strictly larger than the requirement wins. A
                     ' requirement of 0.325 gives 0.375, and exactly 0.25 gives 0.3125.
                     For iw = t1 To t2 Step Mystep
@@ -999,7 +999,7 @@ DONESTUBTYPE:
             Dim K As Double = 1.2
 
             'find strut or waler depth
-            Dim MyS As Strut = P3.Struts(S3.SP_Index)
+            Dim MyS As Strut = If(S3.StrutSectionType = 1, P3.HydraulicStruts(S3.SP_Index).MainStrutSection, P3.Struts(S3.SP_Index))
             Dim DW As Double = MyS.BM.D
             ' For a type 2 section that is not flat, the flange width bf replaces D as the depth.
             Select Case MyS.BM.Type
@@ -1056,7 +1056,7 @@ DONESTUBTYPE:
             Dim K As Double = 1.2
 
             'find strut or waler depth
-            Dim MyS As Strut = P3.Struts(S3.SP_Index)
+            Dim MyS As Strut = If(S3.StrutSectionType = 1, P3.HydraulicStruts(S3.SP_Index).MainStrutSection, P3.Struts(S3.SP_Index))
             Dim DW As Double = MyS.BM.D
             Select Case MyS.BM.Type
                 Case 2 'H-pile
