@@ -97,6 +97,7 @@ Partial Module MOD_SteelConnectionInstance
             ' ConnectionBeamType is not positive.
             If v.STRUT_TAG_TYPE <> 0 Then Exit Sub
             Dim strut As MOD_Struts3D.Strut3DD = MOD_Struts3D.Strut3DD.ReturnFromTag(P3.Struts3D, v.STRUT_TAG)
+            If strut Is Nothing Then Exit Sub
             If strut.GENERALTYPE <> 0 Then Exit Sub
             If v.ConnectionBeamType > 0 Then Exit Sub 'do not attache plate to a sandwiched connection (IT WILL HAVE ON MADE IN OPEN)
             Dim BM As SteelBeam = P3.Struts(strut.SP_Index).BM
@@ -198,6 +199,7 @@ Partial Module MOD_SteelConnectionInstance
             If v.STRUT_TAG_TYPE <> 0 Then Exit Sub
 
             Dim strut As MOD_Struts3D.Strut3DD = MOD_Struts3D.Strut3DD.ReturnFromTag(P3.Struts3D, v.STRUT_TAG)
+            If strut Is Nothing Then Exit Sub
             Dim BM As SteelBeam = P3.Struts(strut.SP_Index).BM
             Dim Bstory As Double
             Dim Hw As Double
@@ -331,7 +333,7 @@ Partial Module MOD_SteelConnectionInstance
                     End If
                     ' Half the flange outstand of the waler section. For example, bf = 300 and tw
                     ' = 10 gives 145.
-                    Dim angDIF_HOR As Double = 0.5 * (P3.WaleSections(WaleSeg.WP_Index).BM.bf - P3.WaleSections(WaleSeg.WP_Index).BM.tw)
+                    Dim angDIF_HOR As Double = 0.5 * (P3.WaleSections(WaleSeg.WL_Index).BM.bf - P3.WaleSections(WaleSeg.WL_Index).BM.tw)
                     SetStiffeners(v, WaleSeg, s4, P3.WallPerimeters, P3.NODES, P3.NODES_VAR, assymetric, P3.WaleSegments, MyI,
                                   PROTOTYPE.Stiffeners(0).T, PROTOTYPE.Stiffeners(0).Weld, angDIF_HOR, P3)
                 End If
@@ -377,7 +379,7 @@ NEXT_V:
                     Dim assymetric As Boolean = True
                     Dim TLIST As New List(Of String)
 
-                    Dim angDIF_HOR As Double = 0.5 * (P3.WaleSections(S3.WP_Index).BM.bf - P3.WaleSections(S3.WP_Index).BM.tw)
+                    Dim angDIF_HOR As Double = 0.5 * (P3.WaleSections(S3.WL_Index).BM.bf - P3.WaleSections(S3.WL_Index).BM.tw)
 
                     SetStiffenersWalerToWaler(S3, W4, v, P3.NODES, P3.NODES_VAR, P3.WallPerimeters, P3.WaleSections, P3.GeneralInfo,
                                               PROTOTYPE.Stiffeners(0).T, PROTOTYPE.Stiffeners(0).Weld, P3)
@@ -471,7 +473,7 @@ NEXT_V:
                         Dim plate As MOD_SlopeStabl.BearingPlate = MOD_SlopeStabl.BearingPlate.ReturnPlateBasedOnTag(P3.BearingPlates, s3.AttachedEndPlateTag)
                         If Not plate Is Nothing Then
                             Dim plateT As Double = plate.t1 * MOD_3D_Project.Project3D.GeneralInfo.ConvDX / Math.Abs(Math.Cos(angDIF))
-                            v = Mod_Math.OffSetNodeObj(S(1), -plateT, angTop, 0)
+                            v = Mod_Math.OffSetNodeObj(S(1), plateT, angTop, 0)
                         End If
                     End If
 
