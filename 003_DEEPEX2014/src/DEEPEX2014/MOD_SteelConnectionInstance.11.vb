@@ -273,15 +273,17 @@ Partial Module MOD_SteelConnectionInstance
             ' Bearing plate connections always start a new detection path. Other types reuse an
             ' existing path until it holds more than 12 points.
             If C.ConnectionBeamType = 0 Then ' bearing plate
+                If C.DetectPath.GRP IsNot Nothing Then C.DetectPath.GRP.Dispose()
                 C.DetectPath.GRP = New Drawing2D.GraphicsPath
             Else
                 If C.DetectPath.GRP Is Nothing Then
                     C.DetectPath.GRP = New Drawing2D.GraphicsPath
                 Else
-                    If C.DetectPath.GRP.PointCount > 12 Then C.DetectPath.GRP = New Drawing2D.GraphicsPath
+                    If C.DetectPath.GRP.PointCount > 12 Then C.DetectPath.GRP.Dispose() : C.DetectPath.GRP = New Drawing2D.GraphicsPath
                 End If
             End If
 
+            If C.DetectPath.REG IsNot Nothing Then C.DetectPath.REG.Dispose()
             C.DetectPath.REG = New Region
             Dim bColor As Color = Color.Yellow
             If TempshowS Then bColor = ModMain.interpolatedColor(ST.RES.StiffStageSummary.StressCheck)
@@ -291,6 +293,7 @@ Partial Module MOD_SteelConnectionInstance
                     Dim STPATH = New Drawing2D.GraphicsPath
 
                     DrawStiffenerPlan(STF, False, g, MyG, Xo, Yo, STPATH, bColor)
+                    STPATH.Dispose()
 
                 End If
             Next
@@ -300,6 +303,7 @@ Partial Module MOD_SteelConnectionInstance
 
                     DrawStiffenerPlan(STF, IsActive, g, MyG, Xo, Yo, STPATH, bColor)
                     C.DetectPath.GRP.AddPath(STPATH, False)
+                    STPATH.Dispose()
                 End If
             Next
 
@@ -319,11 +323,13 @@ Partial Module MOD_SteelConnectionInstance
                         End If
                     End If
                 End If
+                If WELD IsNot Nothing Then WELD.Dispose()
             End If
             ' The Region built from the closed path is what the detection code tests mouse
             ' positions against.
             C.DetectPath.GRP.CloseAllFigures()
             Dim Temp = New Region(C.DetectPath.GRP)
+            C.DetectPath.REG.Dispose()
             C.DetectPath.REG = Temp
         End Sub
 
@@ -332,7 +338,7 @@ Partial Module MOD_SteelConnectionInstance
             Dim Brsh As SolidBrush = New SolidBrush(FillColor)
             Dim ii6 As Integer = C.Path.Count - 1
             ' Fewer than three points draws nothing and leaves GRP unchanged.
-            If Not C.Path.Count > 2 Then Exit Sub
+            If Not C.Path.Count > 2 Then P1.Dispose() : Brsh.Dispose() : Exit Sub
             Dim TArray() As Point = New Point(ii6) {}
             For i As Integer = 0 To ii6
                 ' World to screen: X is measured from Xmin, and Y is flipped from Ymax. Example:
@@ -350,6 +356,8 @@ Partial Module MOD_SteelConnectionInstance
                 P1.DashStyle = Drawing2D.DashStyle.Dash
             End If
             g.DrawPath(P1, GRP)
+            P1.Dispose()
+            Brsh.Dispose()
         End Sub
         ''' <summary>
         ''' Returns the indices of the connections under (MyX, MyY) and marks them selected.
