@@ -61,6 +61,7 @@ Partial Module MOD_SteelConnectionInstance
                     ' are then appended unconnected to the caller's path.
                     GRP.AddPath(GRPA, False)
                 End If
+                GRPA.Dispose()
             Next
 
         End Sub
@@ -78,7 +79,7 @@ Partial Module MOD_SteelConnectionInstance
             Dim myC As New SolidBrush(FillColor)
             ' A weld outline needs at least three vertices to enclose an area. Shorter paths draw
             ' nothing.
-            If (size + 1) < 3 Then Exit Sub
+            If (size + 1) < 3 Then mypen.Dispose() : myC.Dispose() : Exit Sub
             Dim p(size) As Point
 
             For n As Integer = 0 To size
@@ -100,6 +101,8 @@ Partial Module MOD_SteelConnectionInstance
             End If
 
             g.DrawPath(mypen, GRP)
+            mypen.Dispose()
+            myC.Dispose()
 
         End Sub
     End Class
@@ -154,6 +157,7 @@ Partial Module MOD_SteelConnectionInstance
                 xx(3).X = xx(0).X
                 xx(3).Y = xx(1).Y + 2 * offs * HSIZE * MyG.ScaleY
 
+                GRP.Dispose()
                 GRP = New Drawing2D.GraphicsPath
                 GRP.AddLines(xx)
 
@@ -187,6 +191,7 @@ Partial Module MOD_SteelConnectionInstance
                 pp(1).Y = p(lastIndex).Y
                 pp(2).X = pp(1).X
                 pp(2).Y = p(lastIndex).Y - offs * HSIZE * MyG.ScaleY
+                GRP.Dispose()
                 GRP = New Drawing2D.GraphicsPath
                 GRP.AddLines(pp)
                 GRP.CloseFigure()
@@ -213,6 +218,7 @@ Partial Module MOD_SteelConnectionInstance
                 pp(1).Y = p(lastIndex).Y
                 pp(2).X = pp(1).X
                 pp(2).Y = p(lastIndex).Y + offs * HSIZE * MyG.ScaleY
+                GRP.Dispose()
                 GRP = New Drawing2D.GraphicsPath
                 GRP.AddLines(pp)
                 GRP.CloseFigure()
@@ -228,6 +234,8 @@ Partial Module MOD_SteelConnectionInstance
                 ' For both-sides welds the size is written once, above the line.
                 If Not topThick Then g.DrawString(SIZE, myf, Brushes.Black, pp(0))
             End If
+            GRP.Dispose()
+            myf.Dispose()
 
         End Sub
 
