@@ -140,7 +140,11 @@ Partial Module MOD_SteelConnectionInstance
                         End If
                         Select Case C.STRUT_TAG_TYPE
                             Case 0
-                                T(2, Col) = Strut3DD.ReturnFromTag(P3.Struts3D, C.STRUT_TAG).Name
+                                Try
+                                    T(2, Col) = Strut3DD.ReturnFromTag(P3.Struts3D, C.STRUT_TAG).Name
+                                Catch ex As Exception
+                                    T(2, Col) = "Disconnected " & C.STRUT_TAG
+                                End Try
                             Case 1
                                 Dim WS As WaleSegment = WaleSegment.ReturnFromTag(P3.WaleSegments, C.STRUT_TAG)
                                 If WS IsNot Nothing Then T(2, Col) = WS.Name
@@ -160,9 +164,15 @@ Partial Module MOD_SteelConnectionInstance
                         End If
                         If C.HasStubConnection(P3) Then
                             T(11, Col) = C.ReturnStubConnectorDescription(MyI)
-                            T(12, Col) = CStr(Round(C.ConnectorWeld, MyI.RoundDX + 1))
-                            T(13, Col) = CStr(Round(C.ConnectorWeldStressCheckMax, 3))
-                            T(14, Col) = CStr(Round(C.ConnectorAxialShearStressCheckMax, 3))
+                            If C.ConnectionBeamType = 3 Then
+                                T(12, Col) = "N/A"
+                                T(13, Col) = "N/A"
+                                T(14, Col) = "N/A"
+                            Else
+                                T(12, Col) = CStr(Round(C.ConnectorWeld, MyI.RoundDX + 1))
+                                T(13, Col) = CStr(Round(C.ConnectorWeldStressCheckMax, 3))
+                                T(14, Col) = CStr(Round(C.ConnectorAxialShearStressCheckMax, 3))
+                            End If
                             T(15, Col) = CStr(Round(C.ConnectorAxialMemberStressCheckMax, 3))
                         Else
                             T(11, Col) = "N/A"
@@ -235,7 +245,8 @@ Partial Module MOD_SteelConnectionInstance
                 For Each C As SteelConnectionInstance In L
                     Col += 1
                     T(0, Col) = C.NAME
-                    T(1, Col) = WaleSegment.ReturnFromTag(P3.WaleSegments, C.WALER_TAG).Name
+                    Dim W As WaleSegment = WaleSegment.ReturnFromTag(P3.WaleSegments, C.WALER_TAG)
+                    If W IsNot Nothing Then T(1, Col) = W.Name Else T(1, Col) = "N/A"
                     Select Case C.STRUT_TAG_TYPE
                         Case 0
                             T(2, Col) = "S: " & Strut3DD.ReturnFromTag(P3.Struts3D, C.STRUT_TAG).Name
@@ -258,12 +269,13 @@ Partial Module MOD_SteelConnectionInstance
                     If Mod_Math.VAL_IsWithinTolerance(C.Z, z, 0.5) Then
                         Col += 1
                         T(0, Col) = C.NAME
-                        T(1, Col) = WaleSegment.ReturnFromTag(P3.WaleSegments, C.WALER_TAG).Name
+                        Dim W As WaleSegment = WaleSegment.ReturnFromTag(P3.WaleSegments, C.WALER_TAG)
+                        If W IsNot Nothing Then T(1, Col) = W.Name Else T(1, Col) = "N/A"
                         Select Case C.STRUT_TAG_TYPE
                             Case 0
-                                T(2, Col) = Strut3DD.ReturnFromTag(P3.Struts3D, C.STRUT_TAG).Name
+                                T(2, Col) = "S: " & Strut3DD.ReturnFromTag(P3.Struts3D, C.STRUT_TAG).Name
                             Case 1
-                                T(2, Col) = WaleSegment.ReturnFromTag(P3.WaleSegments, C.STRUT_TAG).Name
+                                T(2, Col) = "W: " & WaleSegment.ReturnFromTag(P3.WaleSegments, C.STRUT_TAG).Name
                         End Select
                         T(3, Col) = CStr(Round(C.Z, 3))
                         T(4, Col) = CStr(Round(C.BaseWeld, MyI.RoundDX + 1))
@@ -374,7 +386,7 @@ Partial Module MOD_SteelConnectionInstance
             Select Case STRUT_TAG_TYPE
                 Case 0
                     Dim S As Strut3DD = Strut3DD.ReturnFromTag(P3.Struts3D, STRUT_TAG)
-                    Result = HasStubConnection(S, P3)
+                    If S IsNot Nothing Then Result = HasStubConnection(S, P3)
                 Case 1
                     Result = False
             End Select
@@ -453,7 +465,7 @@ Partial Module MOD_SteelConnectionInstance
             B.Zxx = D ^ 2 * tw / 4
             B.Zyy = D * tw ^ 2 / 4
             B.A = D * tw
-            B.J = Sqrt(B.Ixx ^ 2 + B.Iyy ^ 2)
+            B.J = D * tw ^ 3 / 3
             B.D = D
             B.tw = tw
             ' Radii of gyration r = sqrt(I/A); with the numbers above rX = sqrt(6,666,667/2000) =
