@@ -122,11 +122,12 @@ Partial Module MOD_SteelConnectionInstance
             End If
         End Sub
         Public Shared Sub RemoveNonMatchingConnections(ByRef CL As List(Of SteelConnectionInstance), ByRef WLS As List(Of WaleSegment), ByRef S3 As List(Of Strut3DD))
-            ' An exception ends the pass, but connections already removed stay removed.
+            ' An exception while checking one connection skips that connection and the pass goes on.
             Try
                 If CL.Count = 0 Then Exit Sub
                 ' The loop runs backwards so RemoveAt does not skip the next connection.
                 For i = CL.Count - 1 To 0 Step -1
+                    Try
                     Dim CX As SteelConnectionInstance = CL(i)
                     Dim WL As WaleSegment
                     Select Case CX.STRUT_TAG_TYPE
@@ -138,7 +139,7 @@ Partial Module MOD_SteelConnectionInstance
                                 Continue For
                             Else
                                 If WL.WalerSectionType = eWalerType.WALER Then
-                                    Select Case WLS(WL.WL_Index).WalerSectionType
+                                    Select Case WL.WalerSectionType
                                         Case eWalerType.BRACE, eWalerType.HSUB, eWalerType.VSUB
                                             CL.RemoveAt(i)
                                             Continue For
@@ -156,7 +157,7 @@ Partial Module MOD_SteelConnectionInstance
                                 Continue For
                             Else
                                 If WL.WalerSectionType = eWalerType.WALER Then
-                                    Select Case WLS(WL.WL_Index).WalerSectionType
+                                    Select Case WL.WalerSectionType
                                         Case eWalerType.BRACE, eWalerType.HSUB, eWalerType.VSUB
                                             CL.RemoveAt(i)
                                             Continue For
@@ -170,6 +171,8 @@ Partial Module MOD_SteelConnectionInstance
                     ' Only connections that survive get their plates resized to the current waler
                     ' beam.
                     CX.ResetPlateSizes(Project3D)
+                    Catch ex As Exception
+                    End Try
                 Next
             Catch ex As Exception
 
