@@ -492,13 +492,13 @@ Partial Module MOD_SteelConnectionInstance
                 P11.Z = ZWebSTIFF
                 P12.Z = ZWebSTIFF
 
-                Dim pP11 = P11
-                Dim pP12 = P12
+                Dim pP11 = P11.Clone(False)
+                Dim pP12 = P12.Clone(False)
 
                 pP11.Z = ZWebWELD
                 pP12.Z = ZWebWELD
 
-                If istf > isy Then
+                If istf * 2 > isy Then
 
                     Dim S1 As New SteelStiffener With {.T = tStiff, .Weld = tWeld, .Width = hStr, .Height = Hstiff}
                     S1.Name = "PL" & istf + 1 & "_T"
