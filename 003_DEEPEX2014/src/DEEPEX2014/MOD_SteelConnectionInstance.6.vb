@@ -56,13 +56,13 @@ Partial Module MOD_SteelConnectionInstance
                     Case 3
                         ResI = (bms.bf / 2 - bms.k) / Math.Abs(Math.Cos(angDIF))
                     Case 4
-                        ResI = bms.D / Math.Abs(Math.Cos(angDIF))
+                        ResI = bms.T
                     Case 5
                         ResI = (bms.bf / 2 - bms.k) / Math.Abs(Math.Cos(angDIF))
                     Case 6
                         ResI = bms.tf
                     Case 7
-                        ResI = bms.bf
+                        ResI = bms.bf / Math.Abs(Math.Cos(angDIF))
                     Case 8
                         ResI = bms.tf
                     Case 9
@@ -138,9 +138,9 @@ Partial Module MOD_SteelConnectionInstance
                                 If bf < SB.D Then
                                     ' Where the wale flange is narrower than the pipe, only the
                                     ' arcs inside the flange width are welded. For example, bf =
-                                    ' 300 and D = 600 give Tet = atan(0.5) ≈ 0.4636 and
-                                    ' 4·0.4636·300 ≈ 556, against a full π·600 ≈ 1885.
-                                    Dim Tet = Math.Abs(Math.Atan(bf / SB.D))
+                                    ' 300 and D = 600 give Tet = asin(0.5) ≈ 0.5236 and
+                                    ' 4·0.5236·300 ≈ 628, against a full π·600 ≈ 1885.
+                                    Dim Tet = Math.Abs(Math.Asin(bf / SB.D))
                                     Ang = 4 * Tet * SB.D / 2 / Math.Abs(Math.Cos(AngDIF))
                                 End If
                             End If
