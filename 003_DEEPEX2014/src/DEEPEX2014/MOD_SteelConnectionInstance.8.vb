@@ -435,7 +435,7 @@ Partial Module MOD_SteelConnectionInstance
             WALE2REF.X += WO_ALIGNED / Math.Abs(Math.Cos(THETA0)) * Math.Cos(ANGWALE2)
             WALE2REF.Y += WO_ALIGNED / Math.Abs(Math.Cos(THETA0)) * Math.Sin(ANGWALE2)
 
-            WALEWEB.Add(New Node3D With {.X = 0 + WA_bfULT * Math.Sin(THETA0), .Y = 0 - WA_bfULT, .Z = W1.Z})
+            WALEWEB.Add(New Node3D With {.X = 0 + WA_bfULT / Math.Abs(Math.Cos(THETA0)) * Math.Sin(THETA0), .Y = 0 - WA_bfULT / Math.Abs(Math.Cos(THETA0)) * Math.Cos(THETA0), .Z = W1.Z})
             WALEWEB.Add(New Node3D With {.X = 0 + WA_WALECONEDGE * Math.Sin(THETA0), .Y = 0 - WA_WALECONEDGE * Math.Cos(THETA0), .Z = W1.Z})
             WALEWEB.Add(New Node3D With {.X = WALEWEB(1).X + WA_W, .Y = WALEWEB(1).Y, .Z = W1.Z})
             WALEWEB.Add(New Node3D With {.X = WALEWEB(0).X + WA_W, .Y = WALEWEB(0).Y, .Z = W1.Z})
@@ -521,11 +521,11 @@ Partial Module MOD_SteelConnectionInstance
                         Case W2WStiffnerType.TopLeftPL
                             ST.Path.AddRange(NODE3D.CloneList(WALEWEB))
                             ST.LocationType = 0
-                            NODE3D.SetZ(ST.Path, Z_Wa_Btm)
+                            NODE3D.SetZ(ST.Path, Z_Wa_Top)
                         Case W2WStiffnerType.TopRightPL
                             ST.Path.AddRange(NODE3D.CloneList(WALE2WEB))
                             ST.LocationType = 0
-                            NODE3D.SetZ(ST.Path, Z_Wa_Btm)
+                            NODE3D.SetZ(ST.Path, Z_Wa_Top)
                     End Select
                 Next
                 ' Trims the list so exactly four stiffeners remain.
