@@ -241,8 +241,8 @@ Partial Module MOD_SteelConnectionInstance
                 st.Path.Clear()
                 ' Points 0-3 and 1-2 are the short edges, so N1 and N2 are the ends of the plate's
                 ' mid-thickness line.
-                st.N1 = Node3D.NodeMiddle(DrawMock1(0), DrawMock1(3))
-                st.N2 = Node3D.NodeMiddle(DrawMock1(1), DrawMock1(2))
+                st.N1 = If(indStif Mod 2 = 1, Node3D.NodeMiddle(DrawMock2(0), DrawMock2(3)), Node3D.NodeMiddle(DrawMock1(0), DrawMock1(3)))
+                st.N2 = If(indStif Mod 2 = 1, Node3D.NodeMiddle(DrawMock2(1), DrawMock2(2)), Node3D.NodeMiddle(DrawMock1(1), DrawMock1(2)))
                 st.Width = BASEL
                 st.Height = WFL
                 ' Plates 0 and 2 take the first outline and plates 1 and 3 the shifted one.
@@ -259,11 +259,11 @@ Partial Module MOD_SteelConnectionInstance
                     Case 2
                         st.Path.AddRange(Node3D.CloneList(DrawMock1))
                         st.LocationType = 0
-                        Node3D.SetZ(st.Path, ZB)
+                        Node3D.SetZ(st.Path, ZT)
                     Case 3
                         st.Path.AddRange(Node3D.CloneList(DrawMock2))
                         st.LocationType = 0
-                        Node3D.SetZ(st.Path, ZB)
+                        Node3D.SetZ(st.Path, ZT)
                 End Select
             Next
             ' Plates beyond the fourth are dropped, so the list always ends with four.
