@@ -221,6 +221,10 @@ Partial Public Module MOD_SteelConnectionInstance
                 N.ModifyUnits(U, True)
             Next
 
+            For Each N In ConnectorWelds
+                N.ModifyUnits(U, True)
+            Next
+
             For Each S In Stiffeners
                 S.ModifyUnits(U, True)
             Next
