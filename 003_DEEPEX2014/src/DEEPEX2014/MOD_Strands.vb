@@ -120,7 +120,7 @@ Module MOD_Strands
             End If
             R.D = TempD
             ' Area uses the converted diameter, so Ast is in the project's area unit. Example with
-            ' system 1: 15.24 mm gives 1.524 cm, and pi/4 × 1.524² × 0.76748 ≈ 1.40 cm².
+            ' system 1: 0.6 in stays 0.6 in, and pi/4 × 0.6² × 0.76748 ≈ 0.217 in².
             R.Ast = Math.PI / 4 * TempD ^ 2 * Aeff
             ' The name comes from the diameter as passed in, before conversion, so it stays the
             ' same in every unit system and ReturnMatch can find it.
@@ -129,10 +129,8 @@ Module MOD_Strands
         End Sub
         Public Sub SetStrandMM(ByRef Dmm As Double, ByRef MyI As ProjectInformation, ByRef Aeff As Double)
             Dim TempD As Double = Dmm / 10 'convert to cm
-            If MyI.UnitSystem <> 1 Then
-                ' The diameter is in cm before this scaling.
-                TempD *= UnitConvert(1).Dx / UnitConvert(MyI.UnitSystem - 1).Dx
-            End If
+            ' The diameter is in cm before this scaling; system 1 (English) gets inches.
+            TempD *= UnitConvert(1).Dx / UnitConvert(MyI.UnitSystem - 1).Dx
             R.D = TempD
             R.Ast = Math.PI / 4 * TempD ^ 2 * Aeff
             R.Name = Math.Round(Dmm, 1) & " mm"
@@ -140,9 +138,7 @@ Module MOD_Strands
         End Sub
         Public Sub SetStrandMM(ByRef Dmm As Double, ByRef MyI As ProjectInformation, ByRef Aeff As Double, ByVal BaseName1 As String)
             Dim TempD As Double = Dmm / 10 'convert to cm
-            If MyI.UnitSystem <> 1 Then
-                TempD *= UnitConvert(1).Dx / UnitConvert(MyI.UnitSystem - 1).Dx
-            End If
+            TempD *= UnitConvert(1).Dx / UnitConvert(MyI.UnitSystem - 1).Dx
             R.D = TempD
             R.Ast = Math.PI / 4 * TempD ^ 2 * Aeff
             R.Name = BaseName1 & Math.Round(Dmm, 1) & " mm"
