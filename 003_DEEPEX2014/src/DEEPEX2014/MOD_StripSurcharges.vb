@@ -87,6 +87,11 @@ Public Module MOD_StripSurcharges
             S2.IsPermanent = IsPermanent
             S2.IsSurface = IsSurface
             S2.IsOnWall = IsOnWall
+            S2.IsElastic = IsElastic
+            S2.IsAtLeft = IsAtLeft
+            S2.KeepBehindWall = KeepBehindWall
+            S2.XkeepBack = XkeepBack
+            S2.CutOffAboveElevation = CutOffAboveElevation
 
             S2.LoadCalcType = LoadCalcType
             S2.WMATA_Method = WMATA_Method
@@ -303,7 +308,7 @@ Public Module MOD_StripSurcharges
             If MyVER >= 6.01 Then
                 e = e & WallIndex & vbCrLf
             End If
-            Dim lX As Int32, nD As Int32
+            Dim lX As Int32, nD As Int32 = 1
             Try
                 ' For an empty Q, the upper bound is -1 and no stage lines are written. If the
                 ' call throws, lX stays 0 and the stages are resized to nST + 1.
@@ -312,8 +317,7 @@ Public Module MOD_StripSurcharges
                 RedimPreserveStages(nST)
             End Try
             e = e & lX & vbCrLf
-            ' nD is never assigned, so it is written as 0. The loop below then writes one point
-            ' line per stage, for point 0.
+            ' nD is 1, so the loop below writes two point lines per stage, for points 0 and 1.
             e = e & nD & vbCrLf 'N Dpoints
             For i As Int32 = 0 To lX
                 e = e & Me.IsActive(i) & vbCrLf
@@ -456,7 +460,7 @@ Public Module MOD_StripSurcharges
             Else
                 IsFieldSurcharge = False
             End If
-            If MyVER >= 8.176 Then
+            If MyVER >= 8.172 Then
                 tmp = GetTextToChar(e, i, j, vbCrLf, True)
                 CutOffAboveElevation = tmp
                 i = i + tmp.Length + 2
