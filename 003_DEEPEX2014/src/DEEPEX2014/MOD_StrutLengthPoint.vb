@@ -229,9 +229,9 @@ Public Module MOD_StrutLengthPoint
 
             If Me.IsFixedVertical Then
                 ' The fill comes before the outline so the outline stays visible over it.
-                g.FillEllipse(Brushes.Yellow, cx - size2, cy - size2, size2, size2)
+                g.FillEllipse(Brushes.Yellow, cx - size2, cy - size2, size2 * 2, size2 * 2)
             End If
-            g.DrawEllipse(MyPEN, cx - size2, cy - size2, size2, size2)
+            g.DrawEllipse(MyPEN, cx - size2, cy - size2, size2 * 2, size2 * 2)
         End Sub
 
     End Class
