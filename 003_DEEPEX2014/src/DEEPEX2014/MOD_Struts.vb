@@ -90,7 +90,7 @@ Public Module MOD_Struts
         MyI = Math.PI / 64 * (MyOD ^ 4 - (MyOD - 2 * MyT) ^ 4)
         Try
             PipeSxx = MyI / (MyOD / 2)
-            MyXML.Add_SimpleEqual("Sxx", subDES, GREEK_PI & "(D^4-(D - 2 tp)^4)/(32 D) =" & Math.Round(MyI, MyIN.RoundSX), MyIN.UnitSxx)
+            MyXML.Add_SimpleEqual("Sxx", subDES, GREEK_PI & "(D^4-(D - 2 tp)^4)/(32 D) =" & Math.Round(PipeSxx, MyIN.RoundSX), MyIN.UnitSxx)
         Catch ex As Exception
             PipeSxx = 0
         End Try
@@ -113,7 +113,7 @@ Public Module MOD_Struts
         MyT = Math.Max(MyT, 0)
         Try
             PipeZ = (MyOD ^ 3 - (MyOD - 2 * MyT) ^ 3) / 6
-            MyXML.Add_SimpleEqual("I", subDES, "(D^3 - (D - 2 tp)^3)/6 =" & Math.Round(MyT, MyIN.RoundSX), MyIN.UnitSxx)
+            MyXML.Add_SimpleEqual("Z", subDES, "(D^3 - (D - 2 tp)^3)/6 =" & Math.Round(PipeZ, MyIN.RoundSX), MyIN.UnitSxx)
         Catch ex As Exception
             PipeZ = 0
         End Try
@@ -136,7 +136,7 @@ Public Module MOD_Struts
     ''' clamped to FmaxC from above and FmaxT from below. dPlastic is ByRef state that is rewritten
     ''' only when a limit is hit and kept otherwise, so the caller must carry it between calls for
     ''' the same strut. With all conversions at 1, Fo = 0, E·A/L = 1000 and Diff = 0.5, the force is
-    ''' 500. If FmaxC is 400, it returns 400 instead and dPlastic becomes Diff - dPerkFulLC.
+    ''' 500. If FmaxC is 400, it returns 400 instead and dPlastic grows by Diff - dPerkFulLC.
     ''' </summary>
     Public Function Strut_R(ByVal MyN As Integer, ByRef MyST As Strut, ByVal dx As Double, ByVal dx0 As Double, ByVal Fo As Double, ByVal L As Double, ByVal FmaxC As Double, ByVal FmaxT As Double, ByRef dPlastic As Double, ByRef MyI As ProjectInformation) As Double
         Dim dPerkFulLC As Double
@@ -147,18 +147,18 @@ Public Module MOD_Struts
         Dim MyConvAE As Double = MyI.ConvAE
         Try
             'strut force when fully plastic.
-            dPerkFulLC = MyConvIN * MyConvE * MyST.BM.E * L * (FmaxC - Fo) / (MyST.BM.A * MyConvAE)
-            dPerFulLT = MyConvIN * MyConvE * MyST.BM.E * L * (FmaxT - Fo) / (MyST.BM.A * MyConvAE)
+            dPerkFulLC = MyConvIN * L * (FmaxC - Fo) / (MyConvE * MyST.BM.E * MyST.BM.A * MyConvAE)
+            dPerFulLT = MyConvIN * L * (FmaxT - Fo) / (MyConvE * MyST.BM.E * MyST.BM.A * MyConvAE)
             Diff = dx - dx0 - dPlastic
             Strut_R = Fo + MyConvE * MyST.BM.E * MyST.BM.A * MyConvAE * Diff / (L * MyConvIN)
 
             If Strut_R > FmaxC Then
-                ' The new dPlastic comes from Diff, which already subtracts the previous dPlastic,
-                ' and it overwrites the old value.
-                dPlastic = Diff - dPerkFulLC
+                ' Diff already subtracts the previous dPlastic, so the new offset is added
+                ' to the old value.
+                dPlastic = dPlastic + Diff - dPerkFulLC
                 Strut_R = FmaxC
             ElseIf Strut_R < FmaxT Then
-                dPlastic = Diff - dPerFulLT
+                dPlastic = dPlastic + Diff - dPerFulLT
                 Strut_R = FmaxT
             End If
         Catch ex As Exception
@@ -175,9 +175,9 @@ Public Module MOD_Struts
         Dim MyConvE As Double = MyI.ConvE
         Dim MyConvAE As Double = MyI.ConvAE
         Try 'calculate dx given R
-            DyIeldAxial = dPlastic + MyConvIN * MyConvE * MyST.BM.E * L * (FmaxC - Fo) / (MyST.BM.A * MyConvAE)
-            DyIeldTensile = dPlastic + MyConvIN * MyConvE * MyST.BM.E * L * (FmaxT - Fo) / (MyST.BM.A * MyConvAE)
-            Strut_Dx = dPlastic + dx0 + Fo + MyConvE * MyST.BM.E * L * MyConvIN / (MyST.BM.A * MyConvAE)
+            DyIeldAxial = dPlastic + dx0 + MyConvIN * L * (FmaxC - Fo) / (MyConvE * MyST.BM.E * MyST.BM.A * MyConvAE)
+            DyIeldTensile = dPlastic + dx0 + MyConvIN * L * (FmaxT - Fo) / (MyConvE * MyST.BM.E * MyST.BM.A * MyConvAE)
+            Strut_Dx = dPlastic + dx0 + (MyR - Fo) * L * MyConvIN / (MyConvE * MyST.BM.E * MyST.BM.A * MyConvAE)
 
             If Strut_Dx > DyIeldAxial Then
                 HasYieldedC = True
@@ -751,6 +751,7 @@ Public Module MOD_Struts
         W_se(16) = 30
         W_se(18) = 30
 
+        MyFont.Dispose()
         MyFont = New Font("Times New Roman", 12, FontStyle.Underline)
         myT = MyTITL
         ev.Graphics.DrawString(myT, MyFont, MyBrush, MyHDX, MyHDY)
@@ -766,11 +767,13 @@ Public Module MOD_Struts
             x = tt
             w = MyHDY
             ev.Graphics.DrawRectangle(MyPen, x, w, y, z)
+            MyFont.Dispose()
             MyFont = New Font("Times New Roman", 8, FontStyle.Italic)
             ' Centres text with a half-width estimate of 2.5 per character in the header and 3 in
             ' the body rows.
             q = x + y / 2 - MyList(j, 0).Length * 2.5
             ev.Graphics.DrawString(MyList(j, 0), MyFont, MyBrush, q, MyHDY + 10)
+            MyFont.Dispose()
             MyFont = New Font("Times New Roman", 8, FontStyle.Regular)
             q = x + y / 2 - MyList(j, 1).Length * 2.5
             ev.Graphics.DrawString(MyList(j, 1), MyFont, MyBrush, q, MyHDY + 25)
@@ -783,6 +786,9 @@ Public Module MOD_Struts
                 yy = yy + 20
             Next
         Next
+        MyFont.Dispose()
+        MyPen.Dispose()
+        MyBrush.Dispose()
         Return CInt(yy)
     End Function
 #End Region
@@ -934,6 +940,7 @@ Public Module MOD_Struts
 
         End If
         If MyMatch > 0 Then
+            If MaxSTRF <= 0 Then MaxSTRi = MyCNT(0)
 
             Redesign_StrutSupports = Redesign_StrutSupport(MySP(MaxSTRi), MySTRS, MyResult, MyC, keepSameDepth, KeepWithinLimits, Dplus, Dminus, Dmin, Dmax, DR, Tmin, Tmax, DT, MyI.UnitSystem, DS, MaxSTRi, DSindex, FSS, P3, AutomaticallySelect)
 
@@ -1156,7 +1163,7 @@ Public Module MOD_Struts
                     Dim MySC As General_SoilCode = New General_SoilCode
                     Reset_SoilCode(MySC)
 
-                    DS(maxDI).Return_TempUserCode(maxKI, DS(maxDI).Staging(0).S(k).SoilCode_Index, MySC)
+                    DS(maxDI).Return_TempUserCode(maxKI, DS(maxDI).Staging(0).S(maxKI).SoilCode_Index, MySC)
                     MYFSss = MySC.S(0).F_LV
                     DS(maxDI).SetBeamCheckOverstress(MySC.S(0), BC)
                 End If
@@ -1226,12 +1233,12 @@ Public Module MOD_Struts
                                                         If MyS.IsActive(k) Then
                                                             Check_Steel_Strut(k, BC, BML, DS(D).Supports(LSeq), MySTRS(DS(D).Supports(LSeq).Index), MOD_SteelCodes.SteelCodes(DS(D).MySupportSteelCodeULT), True, True, MyResult2, MyU, LSeq, DS(D).ProjectInfo, False, DS(D), DS(D).Supports(LSeq).MyXML(k), DS(D).Supports(LSeq).IncludeSecondaryPY, MYFSss)
 
-                                                            MyS.ResultsExist(k) = True
-                                                            MyS.Pult(k) = BC.Pa
-                                                            MyS.PultSTR(k) = BC.Pa
+                                                            DS(D).Supports(LSeq).ResultsExist(k) = True
+                                                            DS(D).Supports(LSeq).Pult(k) = BC.Pa
+                                                            DS(D).Supports(LSeq).PultSTR(k) = BC.Pa
                                                             If DS(DS_Index).MySupportSteelCodeULT <> DS(DS_Index).MySupportSteelCodeALL Then
-                                                                Check_Steel_Strut(k, BC, BML, MyS, MySTRS(MyS.Index), MOD_SteelCodes.SteelCodes(DS(D).MySupportSteelCodeALL), True, True, MyResult2, MyU, LSeq, DS(D).ProjectInfo, True, DS(D), DS(D).Supports(LSeq).MyXML(k), DS(D).Supports(LSeq).IncludeSecondaryPY, 1)
-                                                                MyS.ResultsExist(k) = True
+                                                                Check_Steel_Strut(k, BC, BML, DS(D).Supports(LSeq), MySTRS(DS(D).Supports(LSeq).Index), MOD_SteelCodes.SteelCodes(DS(D).MySupportSteelCodeALL), True, True, MyResult2, MyU, LSeq, DS(D).ProjectInfo, True, DS(D), DS(D).Supports(LSeq).MyXML(k), DS(D).Supports(LSeq).IncludeSecondaryPY, 1)
+                                                                DS(D).Supports(LSeq).ResultsExist(k) = True
                                                             End If
                                                             DS(D).Supports(LSeq).Pall(k) = BC.Pa
                                                             DS(D).Supports(LSeq).PallSTR(k) = BC.Pa
@@ -1266,8 +1273,8 @@ Public Module MOD_Struts
     End Function
     ''' <summary>
     ''' Resizes S to two entries, dropping any others. Existing fields of the first two that are not
-    ''' set below are kept. Builds pipe struts PP30x0.5 and PP36x0.75. Weight uses P3.Steel(i), so
-    ''' P3.Steel needs at least two entries.
+    ''' set below are kept. Builds pipe struts PP30x0.5 and PP36x0.75. Weight uses P3.Steel(0), like
+    ''' E and Fy.
     ''' </summary>
     Public Sub SetDefaultStruts(ByRef MyI As ProjectInformation, ByRef S() As Strut, ByRef P3 As MOD_3D_Project.Project3D_Deep)
         ReDim Preserve S(1)
@@ -1300,7 +1307,7 @@ Public Module MOD_Struts
             ' rX is built from the already rounded Ixx and A.
             S(i).BM.rX = Math.Sqrt(S(i).BM.Ixx / S(i).BM.A)
             S(i).BM.rY = S(i).BM.rX
-            S(i).BM.W = S(i).BM.A / (MyI.ConvAE) * P3.Steel(i).g 'weight per unit length
+            S(i).BM.W = S(i).BM.A / (MyI.ConvAE) * P3.Steel(0).g 'weight per unit length
             S(i).BM.Fy = P3.Steel(0).Ft(0)
             ' With both conversions at 1 and Fy = 36, strut 0 gives 0.9 × 36 × 46.34 ≈ 1501 and
             ' Fall ≈ 991.
