@@ -391,9 +391,12 @@ Partial Module MOD_Struts3D
                 If StageProperties(n11).MyN < MyN Then
                     o.MyN = MyN
                     StageProperties.Insert(n11 + 1, o)
-                    Exit For
+                    Exit Sub
                 End If
             Next
+
+            o.MyN = MyN
+            StageProperties.Insert(0, o)
 
         End Sub
         ''' <summary>
