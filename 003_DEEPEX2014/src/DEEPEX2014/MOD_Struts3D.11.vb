@@ -47,7 +47,7 @@ Partial Module MOD_Struts3D
             Case 1 ' hydraulic strut
                 Dim qq As Double
                 A = P3.HydraulicStruts(Me.SP_Index).MainStrutSection.BM.A
-                qq = P3.HydraulicStruts(Me.SP_Index).ReturnEquivalenArea(L, P3.HydraulicStruts(Me.SP_Index).MainStrutSection.BM.E)
+                A = P3.HydraulicStruts(Me.SP_Index).ReturnEquivalenArea(L, P3.HydraulicStruts(Me.SP_Index).MainStrutSection.BM.E)
                 E = P3.HydraulicStruts(Me.SP_Index).MainStrutSection.BM.E
                 Ixx = P3.HydraulicStruts(Me.SP_Index).MainStrutSection.BM.Ixx
                 Iyy = P3.HydraulicStruts(Me.SP_Index).MainStrutSection.BM.Iyy
