@@ -82,7 +82,7 @@ Partial Module MOD_Struts3D
                 ' --- use the STRUT END node -
                 VirtualNODE.X = NN2.X
                 VirtualNODE.Y = NN2.Y
-                VirtualNODE.Z = NN1.Z
+                VirtualNODE.Z = NN2.Z
             Else
                 ' The stub end moves from N2 toward N1 by Stub_L scaled by ConvDX. Example: N2 at
                 ' (0,0), N1 at (10,0), Stub_L = 2, ConvDX = 1 gives (2,0). Dist divides here, so
