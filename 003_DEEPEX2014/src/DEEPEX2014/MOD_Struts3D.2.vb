@@ -313,6 +313,7 @@ Partial Module MOD_Struts3D
                         If P3.Frame3DisCalculated = True And MyDrawResults(25) = True Then BCOLOR = Return_StressCheckColor(MyN, MyDrawResults, OptDrawBlackWhite, P3.Frame3DisCalculated, P3.HydraulicStruts)
                         ' The timber colour replaces the stress brush made above. The section size
                         ' comes from the timber section at SP_Index.
+                        BSPEN.Dispose()
                         BSPEN = New SolidBrush(BCOLOR)
                         BETA = 0.0
                         Y1.D = P3.TimberStrutSections(SP_Index).D
@@ -330,6 +331,7 @@ Partial Module MOD_Struts3D
                                 SCLP, SCL, N1, N2, BETA, C_Off, AutoC_off,
                                 WLBETA1, WLBETA2, Me.DetectPath.GRP, Brushes.LightGray)
                 End Select
+                BSPEN.Dispose()
 
                 'DRAW STRESS RATIO
                 If P3.Frame3DisCalculated = True Then
@@ -373,9 +375,9 @@ Partial Module MOD_Struts3D
 
                                 wang = wang * (180.0 / Math.PI)
                             Else
-                                wang = wang * (180.0 / Math.PI)
                                 XS = XS + (-SLEN * Math.Cos(wang) * 0.5)
                                 YS = YS + (-SLEN * Math.Sin(wang) * 0.5)
+                                wang = wang * (180.0 / Math.PI)
                             End If
                             RotateString(g, WSTR_C, wang, XS, YS, MyFontLarge)
 
@@ -389,6 +391,7 @@ Partial Module MOD_Struts3D
                         Dim ANGA As Double = FindAnglefromX(N1, N2)
                         Dim PP As New Pen(Color.DarkGreen, 3.0)
                         Me.LengthPTS.Item(II).DrawPlan(g, SCLP, MyG, ANGA, PP, 10, Xo, Yo)
+                        PP.Dispose()
                     Next
                 End If
 
@@ -410,6 +413,9 @@ Partial Module MOD_Struts3D
                         YS = Yo + (MyG.Ymax - YC) * MyG.ScaleY
 
                         Dim WSTR_C As String = Me.Name
+                        If OptShowSTRsection = True Then
+                            WSTR_C = WSTR_C & ": " & ReturnQuickDescription(P3)
+                        End If
                         Dim wang As Double = FindAnglefromX(N2.X, N2.Y, N1.X, N1.Y)
                         Dim SLEN As Double = g.MeasureString(WSTR_C, MyFontLarge).Width
                         Dim SWID As Double = g.MeasureString(WSTR_C, MyFontLarge).Height
@@ -422,13 +428,10 @@ Partial Module MOD_Struts3D
 
                             wang = wang * (180.0 / Math.PI)
                         Else
-                            wang = wang * (180.0 / Math.PI)
-
                             XS = XS + (-SLEN * Math.Cos(wang) * 0.5)
                             YS = YS + (-SLEN * Math.Sin(wang) * 0.5)
-                        End If
-                        If OptShowSTRsection = True Then
-                            WSTR_C = WSTR_C & ": " & ReturnQuickDescription(P3)
+
+                            wang = wang * (180.0 / Math.PI)
                         End If
                         RotateString(g, WSTR_C, wang, XS, YS, MyFontLarge)
                     End If
