@@ -52,6 +52,8 @@ Namespace DEEPEX2014
 
                 End If
 ER:
+                pn.Dispose()
+                brN.Dispose()
             End Sub
             ''' <summary>
             ''' Draws one row of struts placed at interval points along wall perimeters or wales.
@@ -555,7 +557,7 @@ L1:
                 If DmaxX1 <= DmaxX2 Then
                     For i = 0 To LMost
                         X1 = CInt(Xo + (((NN1A.X + (dXA * i)) - MyG.Xmin) * MyG.ScaleX))
-                        Y1 = CInt(Yo + ((MyG.Ymax - (NN1A.Y + (dYA * i))) * MyG.ScaleX))
+                        Y1 = CInt(Yo + ((MyG.Ymax - (NN1A.Y + (dYA * i))) * MyG.ScaleY))
                         X2 = CInt(X1 + (Hspace * Math.Cos(ANG0)))
                         ' The sine term is subtracted because screen Y grows downward.
                         Y2 = CInt(Y1 - (Hspace * Math.Sin(ANG0)))
@@ -570,7 +572,7 @@ L1:
                 Else
                     For i = 0 To LMost
                         X1 = CInt(Xo + (((NN1B.X + (dXB * i)) - MyG.Xmin) * MyG.ScaleX))
-                        Y1 = CInt(Yo + ((MyG.Ymax - (NN1B.Y + (dYB * i))) * MyG.ScaleX))
+                        Y1 = CInt(Yo + ((MyG.Ymax - (NN1B.Y + (dYB * i))) * MyG.ScaleY))
                         X2 = CInt(X1 - (Hspace * Math.Cos(ANG0)))
                         Y2 = CInt(Y1 + (Hspace * Math.Sin(ANG0)))
                         g.DrawLine(prBrace, X1, Y1, X2, Y2)
@@ -581,7 +583,7 @@ L1:
 
                 End If
 
-
+                prBrace.Dispose()
             End Sub
         End Class
     End Module
