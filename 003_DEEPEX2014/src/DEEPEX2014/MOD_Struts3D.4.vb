@@ -103,8 +103,8 @@ Partial Module MOD_Struts3D
                         NN1.X = BB.X + OFFset1real * DX
                         NN1.Y = BB.Y + OFFset1real * DY
                         NN1.Z = WLS(WL1_Index).Z
-                        ' PnWP is only set here. Type 1 without UseWaleN1 reads WP(0) inside the
-                        ' Try.
+                        ' PnWP is only set here. Type 1 reads the perimeter from its own wale inside
+                        ' the Try.
                         PnWP = WLS(WL1_Index).WP_Index
                     End If
                     Select Case Me.GENERALTYPE
@@ -163,7 +163,7 @@ Partial Module MOD_Struts3D
                                 Try
                                     Dim SP_Index As Integer = WLS(WL1_Index).SP_Index
                                     If SP_Index >= 0 Then
-                                        LEN = P3.DesignSections(WP(PnWP).DS_Index).Supports(SP_Index).Lfree
+                                        LEN = P3.DesignSections(WP(WLS(WL1_Index).WP_Index).DS_Index).Supports(SP_Index).Lfree
                                     Else
                                         LEN = Luser
                                     End If
@@ -197,9 +197,9 @@ Partial Module MOD_Struts3D
                                     ' is placed without its own stubs. Only a strut referring to
                                     ' itself by tag is excluded.
                                     Strut001.SetStartAndEndNodes(AA1, BB1, NN, Nothing, Nothing, WP, WLS, False, P3, False, False)
-                                    ' Half of this strut's own width is used here, not the target
-                                    ' strut's width.
-                                    WaleWidth2 = PlanWidth(P3) / 2
+                                    ' Half of the target strut's width, so the end lands on its
+                                    ' face.
+                                    WaleWidth2 = Strut001.PlanWidth(P3) / 2
                                     Dim Lenz As Double = Node_DistancePlan(AA1, BB1)
                                     If OffsetFromEnd = True Then
                                         ' The offset is measured in plan, but Z is interpolated
@@ -234,7 +234,7 @@ Partial Module MOD_Struts3D
                         BB2.Y = NN2.Y - WaleWidth2 * Math.Sin(THETA2w)
                         Dim L1 As Double = Node_DistancePlan(BB1, NN1)
                         Dim L2 As Double = Node_DistancePlan(NN1, BB2)
-                        ' Both faces of the target strut are tried, half this strut's width either
+                        ' Both faces of the target strut are tried, half its width either
                         ' side of its axis. The one nearer the start is kept, so the strut stops
                         ' at the near face whichever side it comes from.
                         If L1 <= L2 Then
