@@ -460,6 +460,7 @@ Partial Module MOD_Struts3D
                         If P3.Struts(SP_Index).IsDoubleMember = True Then N1 += P3.Struts(SP_Index).Hspace
 
                     Case 1
+                        N1 = P3.HydraulicStruts(SP_Index).MainStrutSection.BM.bf
                         If P3.HydraulicStruts(SP_Index).MainStrutSection.BM.Type <> 1 Then
                             If P3.HydraulicStruts(SP_Index).MainStrutSection.BM.IsFlat = True Then N1 = P3.HydraulicStruts(SP_Index).MainStrutSection.BM.D
                         Else
