@@ -321,14 +321,16 @@ Partial Module MOD_Struts3D
         End Sub
 
         ''' <summary>
-        ''' Only lengths are scaled: spacing, offsets, hydraulic component lengths and ranges, stage
+        ''' Only lengths are scaled: spacing, offsets, custom length, hydraulic component lengths and ranges, stage
         ''' properties and nodes. Angles are not converted.
         ''' </summary>
         Public Shadows Sub Modify_Units(ByRef U As UnitConversion, ByRef DoRound As Boolean, ByRef ConvertTemp As Boolean, ByRef ConvertToC As Boolean)
             Me.S *= U.L
             Me.OFFset1 *= U.L
             Me.OFFset2 *= U.L
+            Me.Luser *= U.L
             If DoRound = True Then
+                Me.Luser = Math.Round(Me.Luser, U.rL)
                 Me.S = Math.Round(Me.S, U.rL)
                 Me.OFFset1 = Math.Round(Me.OFFset1, U.rL)
                 Me.OFFset2 = Math.Round(Me.OFFset2, U.rL)
