@@ -28,6 +28,8 @@ Partial Module MOD_Struts3D
 
                     Mod_Math.Find_NodeBetweenNodes(SNN(0), SNN(1), dL, NewB, False)
 
+                Else
+                    NewB = NN(N1).Clone(False)
                 End If
             Else
                 If UseWaleN2 Then
@@ -40,6 +42,8 @@ Partial Module MOD_Struts3D
 
                     Mod_Math.Find_NodeBetweenNodes(SNN(0), SNN(1), dL, NewB, False)
 
+                Else
+                    NewB = NN(N2).Clone(False)
                 End If
             End If
             ' Z always comes from the wale elevation, even when no offset was applied.
@@ -237,7 +241,7 @@ err_:
         ''' <summary>
         ''' Same end points as Return_NetLength, except that wale ends are always taken from the
         ''' wale's own N1/N2 nodes. Each wale end is then pushed perpendicular to the wale, in plan,
-        ''' by the wale plan width plus Lconnector. Two connector lengths are then taken off the
+        ''' by the wale plan width. Two connector lengths are then taken off the
         ''' result. Any exception returns 0.
         ''' </summary>
         Function Return_NetLengthMinusWalersAndConnectors(ByRef NN As List(Of MOD_NodeClass.NODE), ByRef MyI As ProjectInformation, ByRef BETA As Double, ByRef C_Off As Double, ByRef AutoC_off As Boolean, ByRef WLS As List(Of WaleSegment), ByRef Lconnector As Double, ByRef P3 As Project3D_Deep) As Double
@@ -328,8 +332,8 @@ err_:
                     ' Rotating the wale direction angle by ±pi/2 gives the in-plan normal used for
                     ' the width shift. Only X and Y move, and Z stays at the wale elevation.
                     anglewleg1 += wdirection1 * Math.PI / 2.0
-                    NN1.X += (lw1 + Lconnector) * Math.Cos(anglewleg1)
-                    NN1.Y += (lw1 + Lconnector) * Math.Sin(anglewleg1)
+                    NN1.X += lw1 * Math.Cos(anglewleg1)
+                    NN1.Y += lw1 * Math.Sin(anglewleg1)
                     Anglestrut -= 90
                 End If
 
@@ -338,8 +342,8 @@ err_:
                     Anglewalenode1 = Mod_Math.FindAngle_From3Points(NN2.X, NN2.Y, NN1.X, NN1.Y, NN(wNODE2).X, NN(wNODE2).Y) * 180.0 / Math.PI
                     lw2 = WLS(WL2_Index).WaleSegment_PlanWidth(P3.WaleSections, P3.DesignSections, P3.WallPerimeters, P3.HydraulicWalers, P3.TimberWalerSections, P3) * P3.GeneralInfo.ConvDX
                     anglewleg2 += wdirection2 * Math.PI / 2.0
-                    NN2.X += (lw2 + Lconnector) * Math.Cos(anglewleg2)
-                    NN2.Y += (lw2 + Lconnector) * Math.Sin(anglewleg2)
+                    NN2.X += lw2 * Math.Cos(anglewleg2)
+                    NN2.Y += lw2 * Math.Sin(anglewleg2)
 
                     Anglewalenode1 -= 90
                 End If
@@ -480,7 +484,11 @@ err_:
             Dim Cst As New MOD_SoilCodes.General_SoilCode()
             Dim Ustage As Integer
             Call MOD_SoilCodes.Reset_SoilCode(Cst)
-            ReDim MySupport.MyXML(IsActive.GetUpperBound(0))
+            If IsCalculated Is Nothing Then
+                ReDim MySupport.MyXML(IsActive.GetUpperBound(0))
+            Else
+                ReDim Preserve MySupport.MyXML(IsActive.GetUpperBound(0))
+            End If
 
             Call SetSupportUnbracedLengthsForLengthPoints()
 
