@@ -215,12 +215,12 @@ Partial Module MOD_Struts3D
                     Dim L1 As Double = D_Lmax(I)
                     Dim L2 As Double = DistPLan - L1
                     MySplay(I) += F_Pa(I) * L1 * L2 / DistPLan
-                    For j = I To im1 - 1
+                    For j = 1 To im1 - 1
                         If I <> j Then
                             If D_Lmax(j) <= D_Lmax(I) Then
-                                MySplay(I) += F_Pa(I) * D_Lmax(j) * L2 / DistPLan
+                                MySplay(I) += F_Pa(j) * D_Lmax(j) * L2 / DistPLan
                             Else
-                                MySplay(I) += F_Pa(I) * (DistPLan - D_Lmax(j)) * L1 / DistPLan
+                                MySplay(I) += F_Pa(j) * (DistPLan - D_Lmax(j)) * L1 / DistPLan
 
                             End If
                         End If
@@ -256,18 +256,19 @@ Partial Module MOD_Struts3D
                         'simmetric position
                         Dim P1 As Double = Math.Max(Mx_a(I - 1), Mx_a(I))
                         Dim M1 As Double = Find_VALinBetweenX(dMid, D_Lmax(I - 1), MySplay(I - 1), D_Lmax(I), MySplay(I))
-                        M1 = M1 + 0.5 * MyWa * dMid * (DistPLan - dMid)
+                        M1 = M1 + 0.5 * MyWa * dMid * (DistPLan - dMid) - Find_VALinBetweenX(dMid, D_Lmax(I - 1), 0.5 * MyWa * D_Lmax(I - 1) * (DistPLan - D_Lmax(I - 1)), D_Lmax(I), 0.5 * MyWa * D_Lmax(I) * (DistPLan - D_Lmax(I)))
                         Dim bmx2 As New Beam_Check
                         Dim DLmaxShort As Double = D_Lmax(I) - D_Lmax(I - 1)
                         bmx2 = SetBasicBeamCheck(DLmaxShort, DistPLan, P3)
-                        bm.Insert(I, bmx2)
+                        bm.Insert(I - 1, bmx2)
 
                         Dim MyL2 As New BeamLoad
                         MyL2.P = P1
                         MyL2.Mx = M1
-                        MyL.Insert(I, MyL2)
-                        ' DeltaAngleList and SindexLint get matching inserts so they stay
-                        ' index-aligned with bm and MyL.
+                        MyL.Insert(I - 1, MyL2)
+                        ' D_Lmax, DeltaAngleList and SindexLint get matching inserts so that
+                        ' MyL(K - 1) stays the check at position K.
+                        D_Lmax.Insert(I, dMid)
                         DeltaAngleList.Insert(I, (0))
                         SindexLint.Insert(I, -1)
                         Exit For
@@ -307,16 +308,16 @@ Partial Module MOD_Struts3D
                         Dim MyP1 As Double = st.MySupport.FxST(i2) * Math.Sin(DeltaAngleList(I))
                         Dim Lp As Double = D_Lmax(INN) - D_Lmax(IPP)
                         Dim L1 As Double = D_Lmax(I) - D_Lmax(IPP)
-                        Dim L2 As Double = DistPLan - L1
+                        Dim L2 As Double = Lp - L1
                         For K = IPP + 1 To INN - 1
                             Dim i3 As Double = D_Lmax(K) - D_Lmax(IPP)
                             Dim Myxx As Double
                             If i3 <= L1 Then
-                                Myxx = MyP1 * D_Lmax(K) * L2 / Lp
+                                Myxx = MyP1 * i3 * L2 / Lp
                             Else
-                                Myxx = MyP1 * (Lp - D_Lmax(K)) * L1 / Lp
+                                Myxx = MyP1 * (Lp - i3) * L1 / Lp
                             End If
-                            AddBeamLoadMyy(MyL(K), Myxx)
+                            AddBeamLoadMyy(MyL(K - 1), Myxx)
 
                         Next
 
@@ -647,8 +648,8 @@ Partial Module MOD_Struts3D
                 i2 = 1
                 S(0, i2) = "Number"
                 S(1, i2) = "(" & MyI.UnitL & ")"
-                S(2, i2) = "(" & MyI.UnitM & ")"
-                S(3, i2) = "(" & MyI.UnitF & ")"
+                S(2, i2) = "(" & MyI.UnitF & ")"
+                S(3, i2) = "(" & MyI.UnitM & ")"
                 S(4, i2) = "-"
 
             End If
