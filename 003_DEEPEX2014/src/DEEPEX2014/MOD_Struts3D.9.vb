@@ -109,16 +109,20 @@ Partial Module MOD_Struts3D
                 ' Rows 0 and 1 hold the header, so strut k goes in row k + 2.
                 Dim i% = ThisR + 2 'raw index
                 S(0, i) = STR3D(ThisR).Name
-                ' Any nonzero type is looked up in P3.HydraulicStruts. JackType 0 means hydraulic,
-                ' and anything else means mechanical.
-                If Not STR3D(ThisR).StrutSectionType = 0 Then
+                ' Types other than steel and timber are looked up in P3.HydraulicStruts. JackType 0
+                ' means hydraulic, and anything else means mechanical.
+                If STR3D(ThisR).StrutSectionType = 2 Then
+                    S(1, i) = "Timber"
+                ElseIf Not STR3D(ThisR).StrutSectionType = 0 Then
                     If P3.HydraulicStruts(STR3D(ThisR).SP_Index).JackType = 0 Then
                         S(1, i) = "Hydraulic"
                     Else : S(1, i) = "Mechanical"
                     End If
                 Else : S(1, i) = "Steel"
                 End If
-                If Not STR3D(ThisR).StrutSectionType = 0 Then
+                If STR3D(ThisR).StrutSectionType = 2 Then
+                    S(2, i) = STR3D(ThisR).ReturnQuickDescription(P3) : S(3, i) = Math.Round(STR3D(ThisR).MySupport.Lfree, 3)
+                ElseIf Not STR3D(ThisR).StrutSectionType = 0 Then
                     S(2, i) = P3.HydraulicStruts(STR3D(ThisR).SP_Index).Name : S(3, i) = "L= " & Math.Round(STR3D(ThisR).MySupport.Lfree, 3) & P3.GeneralInfo.UnitL
                     ' The component breakdown is added only when there is more than one component.
                     If STR3D(ThisR).HYDcomponents.Count > 1 Then
@@ -155,7 +159,7 @@ Partial Module MOD_Struts3D
             If N < 0 Then Exit Sub
             Dim ISU(N) As Boolean
 ' The loop restarts from the first strut after every split, because a split gives other struts new
-' SP_Index values. It ends once no two struts share an SP_Index.
+' SP_Index values. It ends once no two steel struts share an SP_Index.
 nextIccle:  For i = 0 To N
                 ISU(i) = W(i).IsUnique(W, i)
                 If ISU(i) = False Then
@@ -167,10 +171,10 @@ nextIccle:  For i = 0 To N
 
         Private Function IsUnique(ByRef W As List(Of Strut3DD), ByRef MyIndx As Integer) As Boolean
             IsUnique = True
-            ' Only SP_Index is compared, not the section type.
+            ' Only steel struts are compared, since only those are split.
             For i = 0 To W.Count - 1
                 If Not i = MyIndx Then
-                    If W(i).SP_Index = Me.SP_Index Then
+                    If W(i).SP_Index = Me.SP_Index And W(i).StrutSectionType = 0 And Me.StrutSectionType = 0 Then
                         IsUnique = False
                         Exit For
                     End If
@@ -181,8 +185,8 @@ nextIccle:  For i = 0 To N
         Private Shared Sub ExlodeSameStrutList(ByRef MyIndx As Integer, ByRef W As List(Of Strut3DD), ByRef WS() As Strut)
             Dim LIST() As Integer = Nothing
             Dim OldS3Index As Integer = W(MyIndx).SP_Index
-            ' Only steel struts (type 0) are collected here, while IsUnique compares SP_Index for
-            ' every type.
+            ' Only steel struts (type 0) are collected here, as IsUnique compares steel struts
+            ' only.
             ReturnSameStrutIndex(OldS3Index, W, LIST, 0)
             If LIST Is Nothing Then Exit Sub ' there is no other struts sharing the same strut index..., so cool nothing to do
             ' Each strut that shares the section, other than MyIndx, gets a new entry at the end
@@ -397,7 +401,7 @@ nextIccle:  For i = 0 To N
             DL_Moments(MySec, WLS.GetWeight(P3.Timber, P3.GeneralInfo), L.MxDL, L.MyDL)
             Dim sTitle$ = "Optimize strut " & Name & " at El. " & Math.Round(ReturnMyElevation(P3.NODES, P3.WaleSegments, P3.Struts3D), 3) & P3.GeneralInfo.UnitL
             Dim MySTRDES As New TimberPileSTRdesign
-            III = MySTRDES.Optimize(P3.TimberWalerSections, WLS, L, MySec, P3.GeneralInfo, MyC, MyFS, "Timber strut optimization from existing sections", True, True, True, P3.Timber)
+            III = MySTRDES.Optimize(P3.TimberStrutSections, WLS, L, MySec, P3.GeneralInfo, MyC, MyFS, "Timber strut optimization from existing sections", True, True, True, P3.Timber)
             ' Only a positive result replaces the section index. A result of 0 means no section
             ' was chosen.
             If Not III <= 0 Then SP_Index = III
