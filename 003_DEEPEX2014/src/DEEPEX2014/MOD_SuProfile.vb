@@ -87,13 +87,18 @@ Public Module MOD_SuProfile
         End Sub
 
         ''' <summary>
-        ''' Only Name, SoilIndex and PT are read. The TAG and CounterNextTag elements are skipped.
+        ''' Name, SoilIndex, TAG and PT are read. CounterNextTag is restored too, so profiles added
+        ''' after loading do not reuse a loaded tag.
         ''' </summary>
         Public Sub ReadXML(ByRef wn As Xml.XmlNodeList)
             For Each x As Xml.XmlNode In wn
                 Select Case x.LocalName
                     Case "Name"
                         Name = x.InnerText
+                    Case "TAG"
+                        TAG = x.InnerText
+                    Case "CounterNextTag"
+                        CounterNextTag = x.InnerText
                     Case "SoilIndex"
                         SoilIndex = x.InnerText
                     Case "PT"
