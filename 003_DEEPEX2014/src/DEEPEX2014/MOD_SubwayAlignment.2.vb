@@ -152,7 +152,7 @@ Partial Module MOD_SubwayAlignment
                 ElseIf Points(I).Shape = 0 Then
                     Result.Add(Points(I).Point)
                     ArcNumber = 0
-                ElseIf Points(I).Shape = 1 And Points(I + 1).Shape = 1 Then
+                ElseIf Points(I).Shape = 1 AndAlso I < Points.Count - 1 AndAlso Points(I + 1).Shape = 1 Then
                     If ArcNumber = 0 Then
 
                         Dim _ArcPointList As List(Of Node3D) = ArcPoints(Points(I - 1).Point, Points(I).Point, Points(I + 1).Point, Points(I).Shape, Multiplier)
@@ -242,16 +242,16 @@ Partial Module MOD_SubwayAlignment
                 Dim DivisionAngle2 As Double
 
                 'PROBABIRI SIMPLIFICUINGD
-                centery = (e - ((a * f) / c)) / (b - ((a * d) / c))
-                centerx = (f - (d * centery)) / c
+                centery = ((a * f) - (c * e)) / ((a * d) - (b * c))
+                centerx = ((e * d) - (b * f)) / ((a * d) - (b * c))
 
                 'Find Radius
 
                 radius = Math.Sqrt(Math.Pow((x1 - centerx), 2) + Math.Pow((y1 - centery), 2))
 
                 'finds the center of the circle
-                centery = (e - ((a * f) / c)) / (b - ((a * d) / c))
-                centerx = (f - (d * centery)) / c
+                centery = ((a * f) - (c * e)) / ((a * d) - (b * c))
+                centerx = ((e * d) - (b * f)) / ((a * d) - (b * c))
 
                 ' For three points with no finite circle, such as collinear ones, Nothing is
                 ' returned. The caller's indexing then throws, so the Catch below keeps only the
