@@ -406,9 +406,9 @@ Partial Module MOD_SubwayAlignment
                 Myp.Point.Y = v.y
                 Myp.Point.Z = v.z
                 If v.bulge = 0 Then
-                    Myp.Shape = AlignmentNode.SHAPE_CURVE
-                Else
                     Myp.Shape = AlignmentNode.SHAPE_LINE
+                Else
+                    Myp.Shape = AlignmentNode.SHAPE_CURVE
                 End If
                 Points.Add(Myp)
             Next
