@@ -41,34 +41,35 @@ Partial Module MOD_SubwayAlignment
                     For i = 0 To ListofPosibleAligments.Count - 1
                         Dim lisstToWorkai As List(Of Integer) = ListofPosibleAligments(i)
                         Dim ListToWorkSt As List(Of Integer) = ListwithCandidatesList(i)
-                        ' Each segment of a route becomes its own SubwayAlignment, and each of
-                        ' them carries every station of the route.
+                        ' All segments of a route are joined into one SubwayAlignment, which
+                        ' carries every station of the route.
+                        Dim alignmentTemp As New SubwayAlignment
                         For j = 0 To lisstToWorkai.Count - 1
-                            Dim alignmentTemp As New SubwayAlignment
-                            ' Starting at 1 skips the first node of NodeList; a NodeList with one
-                            ' node or none adds no points.
-                            For k = 1 To p3.SubwayOptionNodes(lisstToWorkai(j)).NodeList.Count - 1
+                            ' A node lying in plan on the last added point, such as a joint
+                            ' shared with the previous segment, is not added again.
+                            For k = 0 To p3.SubwayOptionNodes(lisstToWorkai(j)).NodeList.Count - 1
+                                If alignmentTemp.Points.Count > 0 AndAlso NodesMatchPlan(alignmentTemp.Points(alignmentTemp.Points.Count - 1).Point, p3.SubwayOptionNodes(lisstToWorkai(j)).NodeList(k)) Then Continue For
                                 Dim alignmentNodeTemp As New AlignmentNode
                                 alignmentNodeTemp.Shape = 0
                                 alignmentNodeTemp.Point = p3.SubwayOptionNodes(lisstToWorkai(j)).NodeList(k).Clone
                                 alignmentTemp.Points.Add(alignmentNodeTemp.Clone)
                             Next
-                            ' Station templates take depth from the argument and their other
-                            ' fields from the option's first template ST(0); Points is assigned
-                            ' rather than cloned.
-                            For k = 0 To ListToWorkSt.Count - 1
-                                Dim StationTemplateTemp As New StationTemplate
-                                StationTemplateTemp.Depth = depth
-                                StationTemplateTemp.PointOfRef = p3.SubwayOptimizer.StationOptions(ListToWorkSt(k)).ST(0).PointOfRef
-                                StationTemplateTemp.width = p3.SubwayOptimizer.StationOptions(ListToWorkSt(k)).ST(0).width
-                                StationTemplateTemp.Length = p3.SubwayOptimizer.StationOptions(ListToWorkSt(k)).ST(0).Length
-                                StationTemplateTemp.Points = p3.SubwayOptimizer.StationOptions(ListToWorkSt(k)).ST(0).Points
-                                alignmentTemp.Stations.Add(StationTemplateTemp)
-                            Next
-                            If alignmentTemp IsNot Nothing Then
-                                AllAlignments.Add(alignmentTemp.Clone(True))
-                            End If
                         Next
+                        ' Station templates take depth from the argument and their other
+                        ' fields from the option's first template ST(0); Points is assigned
+                        ' rather than cloned.
+                        For k = 0 To ListToWorkSt.Count - 1
+                            Dim StationTemplateTemp As New StationTemplate
+                            StationTemplateTemp.Depth = depth
+                            StationTemplateTemp.PointOfRef = p3.SubwayOptimizer.StationOptions(ListToWorkSt(k)).ST(0).PointOfRef
+                            StationTemplateTemp.width = p3.SubwayOptimizer.StationOptions(ListToWorkSt(k)).ST(0).width
+                            StationTemplateTemp.Length = p3.SubwayOptimizer.StationOptions(ListToWorkSt(k)).ST(0).Length
+                            StationTemplateTemp.Points = p3.SubwayOptimizer.StationOptions(ListToWorkSt(k)).ST(0).Points
+                            alignmentTemp.Stations.Add(StationTemplateTemp)
+                        Next
+                        If alignmentTemp IsNot Nothing Then
+                            AllAlignments.Add(alignmentTemp.Clone(True))
+                        End If
                     Next
                 End If
             End If
