@@ -426,6 +426,7 @@ continuefor:
                 Next
                 If flag2 Then newMidList.Add(BiggerMidList(i))
             Next
+            Return newMidList
 
         End Function
 
@@ -573,7 +574,7 @@ continuefor:
                     newpoiterlist.Add(tempnodeAl)
                 Next
             Next
-            subwayaligment.Points = newpoiterlist
+            subwayaligment.Points = returnList
         End Sub
 
     End Class
