@@ -44,11 +44,14 @@ Partial Module MOD_SubwayAlignment
 
             ' Exceptions are checked against the project's first subway line, not the
             ' subwayaligment argument.
-            getnextpoint(roads:=p3.CadMapperRoads.Roads, points:=pointlist,
-                         endpoint:=endpt, IndexList:=branchedchoseindexes, Bannedroads:=exceptionslist,
-                         bannedIndividualRoads:=individualbannedroads,
-                         BannedIndexes:=exceptionsindexes, finishingindex:=inicialIndex,
-                         subwayaligment:=p3.SubwayLines.Item(0), continueLoop:=stationLoop1, SubwayLineIsAccepted:=copypoint)
+            Do While stationLoop1
+                getnextpoint(roads:=p3.CadMapperRoads.Roads, points:=pointlist,
+                             endpoint:=endpt, IndexList:=branchedchoseindexes, Bannedroads:=exceptionslist,
+                             bannedIndividualRoads:=individualbannedroads,
+                             BannedIndexes:=exceptionsindexes, finishingindex:=inicialIndex,
+                             subwayaligment:=p3.SubwayLines.Item(0), continueLoop:=stationLoop1, SubwayLineIsAccepted:=copypoint)
+            Loop
+            aligmentpoints = pointlist
 
 
             Dim repeatedpts As List(Of Boolean) = New List(Of Boolean)
@@ -148,13 +151,13 @@ Partial Module MOD_SubwayAlignment
                                         smalerdiference = distb2
 
                                         ' Reaching EndingErrorDistance of the destination ends the
-                                        ' search at once; the jump skips the append block below,
-                                        ' so this road's points are not added to points.
+                                        ' search at once; this road's points are still appended
+                                        ' below.
                                         If distb2 < EndingErrorDistance Then
                                             endcondition = True
                                             continueLoop = False
                                             BannedIndexes.Add(index)
-                                            GoTo endloop
+                                            Exit For
                                         End If
                                     End If
                                 Else
@@ -166,7 +169,7 @@ Partial Module MOD_SubwayAlignment
                                         endcondition = True
                                         continueLoop = False
                                         BannedIndexes.Add(index)
-                                        GoTo endloop
+                                        Exit For
                                     End If
                                 End If
                             End If
@@ -175,33 +178,33 @@ Partial Module MOD_SubwayAlignment
                     Else
 
                         If distb3 <= errordistance Then
-                            If Node_Distance(nextpoint, nodataroad3D) > distb4 Then
+                            If Node_Distance(nextpoint, lastpointroad3D) > distb4 Then
                                 'NOTA == me confundo con 1 y 2 pero es practicamente lo mismo y es solo relevante si hay un gran angulo junto a otra carretera (no pasa siempre)
-                                If distb2 < smalerdiference And roads(index).RoadPoints.Count > 1 Or smalerdiference = -1 Then
+                                If distb4 < smalerdiference And roads(index).RoadPoints.Count > 1 Or smalerdiference = -1 Then
                                     If points.Count > 2 Then
                                         If acceptible_angle(FindAngle_From3Points(roads.Item(index).RoadPoints.Item(roads.Item(index).RoadPoints.Count - 1), points.Item(points.Count - 2).ToNode, roads.Item(index).RoadPoints.Item(roads.Item(index).RoadPoints.Count - 2)), 0.6) Then
                                             islasubwayline = True
                                             index2 = index
-                                            smalerdiference = distb2
+                                            smalerdiference = distb4
 
-                                            If distb2 < EndingErrorDistance Then
+                                            If distb4 < EndingErrorDistance Then
                                                 endcondition = True
                                                 continueLoop = False
                                                 BannedIndexes.Add(index)
-                                                GoTo endloop
+                                                Exit For
                                             End If
 
                                         End If
                                     Else
                                         islasubwayline = True
                                         index2 = index
-                                        smalerdiference = distb2
+                                        smalerdiference = distb4
 
-                                        If distb2 < EndingErrorDistance Then
+                                        If distb4 < EndingErrorDistance Then
                                             endcondition = True
                                             continueLoop = False
                                             BannedIndexes.Add(index)
-                                            GoTo endloop
+                                            Exit For
                                         End If
                                     End If
                                 End If
@@ -253,19 +256,22 @@ Partial Module MOD_SubwayAlignment
                         ' points is ByRef, so the caller's variable now refers to the trimmed
                         ' list.
                         points = newpointlist
+                        IndexList = newlist
                         continueLoop = True
 
                     End If
                 End If
             Else
 
-                ' Starts at 1 because point 0 lay within errordistance of the current location;
-                ' points are copied in stored order and Z is left at its default.
+                ' Skips the road end that lay within errordistance of the current location;
+                ' points are copied in travel order and Z is left at its default.
+                Dim reversedroad As Boolean = Node_Distance(points.Item(points.Count - 1).ToNode, roads.Item(index2).RoadPoints.Item(0)) > errordistance
                 For index = 1 To roads.Item(index2).RoadPoints.Count - 1
 
+                    Dim roadpointindex As Integer = If(reversedroad, roads.Item(index2).RoadPoints.Count - 1 - index, index)
                     Dim nodedata3D As Node3D = New Node3D
-                    nodedata3D.X = roads.Item(index2).RoadPoints.Item(index).X
-                    nodedata3D.Y = roads.Item(index2).RoadPoints.Item(index).Y
+                    nodedata3D.X = roads.Item(index2).RoadPoints.Item(roadpointindex).X
+                    nodedata3D.Y = roads.Item(index2).RoadPoints.Item(roadpointindex).Y
 
 
                     points.Add(nodedata3D)
@@ -317,8 +323,8 @@ endloop:
                 Y = Y + station.Points.Item(index).Point.Y
             Next
 
-            x = x / (station.Points.Count - 1)
-            Y = Y / (station.Points.Count - 1)
+            x = x / station.Points.Count
+            Y = Y / station.Points.Count
 
             Dim aligmentpoint As Node3D = New Node3D
             aligmentpoint.X = x
@@ -388,6 +394,7 @@ endloop:
 
 
             Dim dif1ANgle As Double = Math.Abs(angle1 - angle2)
+            If dif1ANgle > Math.PI Then dif1ANgle = (2 * Math.PI) - dif1ANgle
 
             If dif1ANgle <= angleDiferrence Then
                 Return True
