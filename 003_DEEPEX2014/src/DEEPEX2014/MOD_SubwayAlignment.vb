@@ -296,15 +296,15 @@ Partial Public Module MOD_SubwayAlignment
             For ip = 0 To Points.Count - 1
                 'Temporary drawing
                 If ip = selectedpoint Then
-                    With New Pen(Color.Red, 3)
-                        .DashStyle = Drawing2D.DashStyle.Solid
+                    Using redPen As New Pen(Color.Red, 3)
+                        redPen.DashStyle = Drawing2D.DashStyle.Solid
                         ' Subtracting 3 centres the 6-pixel marker on the point. Ymax minus Y
                         ' flips the axis because screen Y grows downward.
                         Xi = (Points(ip).Point.X - MyG.Xmin) * MyG.ScaleX - 3 + Xo
                         Yi = (MyG.Ymax - Points(ip).Point.Y) * MyG.ScaleY - 3 + Yo
-                        g.DrawEllipse(New Pen(Color.Red, 3), Xi, Yi, 6, 6)
+                        g.DrawEllipse(redPen, Xi, Yi, 6, 6)
                         ArcNumber = 0
-                    End With
+                    End Using
                 Else
                     Xi = (Points(ip).Point.X - MyG.Xmin) * MyG.ScaleX - 3 + Xo
                     Yi = (MyG.Ymax - Points(ip).Point.Y) * MyG.ScaleY - 3 + Yo
@@ -333,6 +333,9 @@ Partial Public Module MOD_SubwayAlignment
             ' drawn; it only sets a band two pixels wider than the route for click detection.
             p.Widen(pen1)
             MyDetect.GRP.AddPath(p, False)
+            pen1.Dispose()
+            p.Dispose()
+            GRP.Dispose()
 
             ' Stations are drawn after the route so they lie on top of it.
             For Each sc As StationTemplate In Stations
@@ -361,13 +364,13 @@ L0:
             For ip = 0 To Points.Count - 1
                 'Temporary drawing
                 If ip = selectedpoint Then
-                    With New Pen(Color.Red, 3)
-                        .DashStyle = Drawing2D.DashStyle.Solid
+                    Using redPen As New Pen(Color.Red, 3)
+                        redPen.DashStyle = Drawing2D.DashStyle.Solid
                         Xi = (Points(ip).Point.X - MyG.Xmin) * MyG.ScaleX - 3 + Xo
                         Yi = (MyG.Ymax - Points(ip).Point.Z) * MyG.ScaleY - 3 + Yo
-                        g.DrawEllipse(New Pen(Color.Red, 3), Xi, Yi, 6, 6)
+                        g.DrawEllipse(redPen, Xi, Yi, 6, 6)
                         ArcNumber = 0
-                    End With
+                    End Using
                 Else
                     Xi = (Points(ip).Point.X - MyG.Xmin) * MyG.ScaleX - 3 + Xo
                     Yi = (MyG.Ymax - Points(ip).Point.Z) * MyG.ScaleY - 3 + Yo
@@ -394,6 +397,9 @@ L0:
             Dim pen1 As New Pen(Color.Yellow, MyPen.Width + 2)
             p.Widen(pen1)
             MyDetect2d.GRP.AddPath(p, False)
+            pen1.Dispose()
+            p.Dispose()
+            GRP.Dispose()
 
             For Each sc As StationTemplate In Stations
                 sc.Draw(g, MyG, Color.BlueViolet)
