@@ -212,7 +212,7 @@ Module MOD_SupportElementCalculator
             Try
                 Call PAC.AnalyzeOneStage(P3, MyN, MySoils, DS, F.MyPile.MyPile.MyPile, AnalysisProfile.H, PileResults, MyBoring, LG, TrapLoads, True, False, Nothing, DR_SIDE)
             Catch ex As Exception
-
+                Throw
             End Try
 
             Return PileResults
@@ -286,13 +286,13 @@ Module MOD_SupportElementCalculator
             Next
 
             ' LuV and the support index are written onto the pile before the analysis. Li(0) must
-            ' exist, or the Try skips the analysis without notice.
+            ' exist, or the analysis fails and the error is passed to the caller.
             F.MyPile.MyPile.MyPile.LuV = F.LuV
             Try
                 F.MyPile.MyPile.MyPile.Li(0).NonHelicalIndex = F.Index
                 Call PAC.AnalyzeOneStage(P3, MyN, MySoils, DS, F.MyPile.MyPile.MyPile, AnalysisProfile.H, PileResults, MyBoring, LG, TrapLoads, True, False, Nothing, DR_Side)
             Catch ex As Exception
-
+                Throw
             End Try
 
             Return PileResults
@@ -331,6 +331,7 @@ Module MOD_SupportElementCalculator
             Dim PAC As PileAnalysisCalculator = New PileAnalysisCalculator
 
             PAC.OptpasfromFEM = UseFem
+            PAC.femresults = F.FEMres
 
             Dim TrapLoads As TrapLoadGroup
             Dim DpushOver = F.MyPile.MyPile.MyPile.GetDiameterBasic(0, DS.ProjectInfo, P3.HelicalAnchors, P3.NonHelicalSections)
@@ -411,9 +412,9 @@ Module MOD_SupportElementCalculator
 
             DS.MoveToProjectXY(F.x1, F.y1, 0.0)
             If DS.GetNumberOfWalls > 0 Then
-                ' This loop counts upward to 1, so its body runs only when GetNumberOfWalls is 0
-                ' or 1.
-                For i = DS.GetNumberOfWalls To 1
+                ' GetNumberOfWalls is the last Staging index. This loop counts down to 1, so only
+                ' Staging(0) remains.
+                For i = DS.GetNumberOfWalls To 1 Step -1
                     DS.Staging.RemoveAt(i)
                 Next
             End If
@@ -431,7 +432,7 @@ Module MOD_SupportElementCalculator
             ' LAT_ANALYSIS_TYPE is ByRef, so the caller's variable is also set to 0.
             LAT_ANALYSIS_TYPE = 0
             ' IsFEM3D stays False, so the boring is looked up by X on the prepared section.
-            CalculatePileCapacityAllStages(DS, F, W, LAT_ANALYSIS_TYPE, True, P3)
+            CalculatePileCapacityAllStages(DS, F, W, LAT_ANALYSIS_TYPE, OPTfromfem, P3)
 
         End Sub
     End Class
