@@ -398,12 +398,11 @@ Public Module MOD_SupportElementGroup
                             ' give 5.
                             Dim VloadBOT As Double = Math.Sqrt(SI.MyRes.StressPoints(MYstage).PYpileRES(0).VBOT_XX ^ 2 + SI.MyRes.StressPoints(MYstage).PYpileRES(0).VBOT_YY ^ 2)
                             Dim coeff As Double = 0.25
-                            ' The axial term is added after the Max, so it accumulates over every
-                            ' active pile rather than applying to one pile. For example, take two
+                            ' The axial term is added to each pile's own shear before the Max, so
+                            ' the result is the largest single-pile value. For example, take two
                             ' piles each with VloadBOT 5, Paxial 8 and Cos of the angle equal to
-                            ' 1. The first gives Max(0,5)+0.25*8 = 7, and the second gives
-                            ' Max(7,5)+2 = 9.
-                            vMaxOUT = Math.Max(vMaxOUT, VloadBOT) + coeff * Math.Abs(Math.Cos(RAD(SI.MyPile.MyPile.Angle)) * SI.MyRes.StressPoints(MYstage).PYpileRES(0).Paxial)
+                            ' 1. Each gives 5+0.25*8 = 7, and the result is Max(7,7) = 7.
+                            vMaxOUT = Math.Max(vMaxOUT, VloadBOT + coeff * Math.Abs(Math.Cos(RAD(SI.MyPile.MyPile.Angle)) * SI.MyRes.StressPoints(MYstage).PYpileRES(0).Paxial))
                     End Select
                 Next
             Next
@@ -726,7 +725,9 @@ Public Module MOD_SupportElementGroup
         Public Function GetMaxPileDZ(ByRef MyN As Integer) As Double
             Dim tmp As Double = 0
             For Each S1 In Items
-                tmp = Math.Max(S1.MyRes.GetMaxDz(MyN), tmp)
+                If S1.Type = 4 Then
+                    tmp = Math.Max(S1.MyRes.GetMaxDz(MyN), tmp)
+                End If
             Next
             Return tmp
         End Function
