@@ -162,7 +162,7 @@ Partial Module MOD_Supports
             T1 = 0.0#
             T2 = 0.0#
             MyXML.Add_SimpleEqual("L", "intersection", CStr(Math.Round(v.Linteresect, 3)), " from face to max force (equivalent free length)")
-            MyXML.Add_SimpleEqual("L", "e", CStr(Math.Round(Lfix + Lfix - v.Linteresect, 3)), " approximate effective length beyond intersection")
+            MyXML.Add_SimpleEqual("L", "e", CStr(Math.Round(Lfree + Lfix - v.Linteresect, 3)), " approximate effective length beyond intersection")
 
             ' Walking back from the far end, the first node within Linteresect of node 0 brackets
             ' the intersection. T2 still holds the distance of node r+1, or 0 on the first pass.
