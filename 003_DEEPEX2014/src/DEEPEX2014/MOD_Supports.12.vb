@@ -185,7 +185,7 @@ Partial Module MOD_Supports
                 'save results
                 SoilReinfResults(MyN).ConnectionStrengthDES = Nit1
                 'glue
-                If Nit1 > 0 Then
+                If Nit1 > 0 AndAlso Me.FEMres Is Nothing = False Then
 
                     ' Face force from the first two FE nodes, negated as Nmin is above.
                     Dim Tmin As Double = Math.Max(-Me.FEMres(MyN).Nt(0), -Me.FEMres(MyN).Nt(1))
@@ -433,8 +433,8 @@ Partial Module MOD_Supports
                             ' gives 3.
                             QyLeft = Po / Math.Abs(XLeft - XRight)
                             QyRight = Po / Math.Abs(XLeft - XRight)
-                            RL.Qy(i) = QyLeft
-                            RL.Qy(i) = QyRight
+                            RL.Qy(i) += QyLeft
+                            RL.Qy(i + 1) += QyRight
                         Next
                     Catch ex As Exception
 
