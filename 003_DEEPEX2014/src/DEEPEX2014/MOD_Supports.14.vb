@@ -108,8 +108,8 @@ Partial Public Class Support_New
                         B.MaX = B.MaX / FS_Limit
                         MySP.MyXML(MyJ).Add_TwoParameterFractionExtended("Design moment capacity in x M", "x.all", "M", "x.ult", "", "FS", "", "", Math.Round(B.MaX, DS.ProjectInfo.RoundM), DS.ProjectInfo.UnitM, MaxCap, 1, 1, FS_Limit)
                         B.MaY = B.MaY / FS_Limit
-                        B.Pa = B.Pa / FS_Limit
                         MaxCap = B.Pa
+                        B.Pa = B.Pa / FS_Limit
                         MySP.MyXML(MyJ).Add_TwoParameterFractionExtended("Design axial load capacity in x P", "all", "P", "ult", "", "FS", "", "", Math.Round(B.Pa, DS.ProjectInfo.RoundM), DS.ProjectInfo.UnitM, MaxCap, 1, 1, FS_Limit)
                         B.StressCheck = B.StressCheck * FS_Limit
                         ' A hydraulic strut with a rated strength may return a zero ratio. In that
@@ -148,8 +148,8 @@ Partial Public Class Support_New
                         B.MaX = B.MaX / FS_Limit
                         MySP.MyXML(MyJ).Add_TwoParameterFractionExtended("Design moment capacity in x M", "x.all", "M", "x.ult", "", "FS", "", "", Math.Round(B.MaX, DS.ProjectInfo.RoundM), DS.ProjectInfo.UnitM, MaxCap, 1, 1, FS_Limit)
                         B.MaY = B.MaY / FS_Limit
-                        B.Pa = B.Pa / FS_Limit
                         MaxCap = B.Pa
+                        B.Pa = B.Pa / FS_Limit
                         MySP.MyXML(MyJ).Add_TwoParameterFractionExtended("Design axial load capacity in x P", "all", "P", "ult", "", "FS", "", "", Math.Round(B.Pa, DS.ProjectInfo.RoundM), DS.ProjectInfo.UnitM, MaxCap, 1, 1, FS_Limit)
                         B.StressCheck = B.StressCheck * FS_Limit
                         MySP.MyXML(MyJ).Add_TwoParameterMultiply("Stress check STR", "all", "STR", "ult", "FS", "", Math.Round(B.StressCheck, 3), " ")
@@ -301,8 +301,8 @@ Partial Public Class Support_New
                 MySP.MyXML(MyN).Add_TwoParameterMultiply("Stress check STR", "all", "STR", "ult", "FS", "", Math.Round(B.StressCheck, 3), " ")
                 MySP.ResultsExist(MyN) = True
             End If
-            ' Raker moments add the dead-load parts without taking absolute values.
-            MySP.M(MyN) = Math.Max(MyL.Mx + MyL.MxDL, MyL.Myy + MyL.MyDL)
+            ' Raker moments add the dead-load parts to the absolute moments.
+            MySP.M(MyN) = Math.Max(Math.Abs(MyL.Mx) + MyL.MxDL, Math.Abs(MyL.Myy) + MyL.MyDL)
             MySP.MxALL(MyN) = B.MaX
             MySP.MyALL(MyN) = B.MaY
             MySP.Pall(MyN) = B.Pa
@@ -310,7 +310,8 @@ Partial Public Class Support_New
             MySP.StressCheck(MyN) = Math.Round(B.StressCheck, 3)
             MySP.StressCheckSTR(MyN) = MySP.StressCheck(MyN)
         Catch ex As Exception
-
+            MySP.ResultsExist(MyN) = False
+            MySP.MyXML(MyN).Add_SimpleText("Raker structural check could not be completed: " & ex.Message)
         End Try
 
 
