@@ -176,7 +176,7 @@ Partial Module MOD_Supports
                             MySP.PallSTR(MyN) = Math.Min(P3.HelicalAnchors(TBindex).Qshaft * P3.HelicalAnchors(TBindex).MyTB.AllSTR, P3.HelicalAnchors(TBindex).QuT * P3.HelicalAnchors(TBindex).MyTB.AllSTR * 0.5 / 0.6)
 
                             If Not P3.HelicalAnchors(TBindex).MyTB.UserGeoCap Then
-                                MySP.PultGEO(MyN) = P3.HelicalAnchors(TBindex).Helical_GEOCAP(MyN, DS.Staging(MySP.WallIndex).S(MyN), DS.Staging(MySP.WallIndex).S(MyN), P3.HelicalAnchors(MySP.Index), MyW, P3.HelicalAnchors(MySP.Index).MyTB, MySP, MyB, DS.Water(MySP.WallIndex, MyN), UnitSys, MySoils, tempUserCode, DS, FS_Bearing, FS_ShaftHelical, MySP.PallGEO(MyN), UseCustomLineMode, UseSlopeCodeB, DS.Staging(MySP.WallIndex).Wres, P3)
+                                MySP.PultGEO(MyN) = P3.HelicalAnchors(TBindex).Helical_GEOCAP(MyN, DS.Staging(MySP.WallIndex).S(MyN), DS.Staging(MySP.WallIndex).S(MyN), P3.HelicalAnchors(TBindex), MyW, P3.HelicalAnchors(TBindex).MyTB, MySP, MyB, DS.Water(MySP.WallIndex, MyN), UnitSys, MySoils, tempUserCode, DS, FS_Bearing, FS_ShaftHelical, MySP.PallGEO(MyN), UseCustomLineMode, UseSlopeCodeB, DS.Staging(MySP.WallIndex).Wres, P3)
                                 ' FS_GEO is the ratio of ultimate to design capacity. When PallGEO
                                 ' is zero or negative, FS_Bearing is used instead of dividing by
                                 ' it.
