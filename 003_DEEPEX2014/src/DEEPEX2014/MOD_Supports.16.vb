@@ -199,7 +199,7 @@ Partial Module MOD_Supports
                                                     DS(I).Return_TempUserCode(TX, UserCodeIndex, Gsc)
                                                     ' Gsc has just been filled for this stage and code,
                                                     ' and the design update relies on that order.
-                                                    Update_SupportDesign(TX, DS(I).Supports, DS(I).MyWall(DS(I).Supports(iSP).WallIndex), P3.Borings(DS(I).BoringIndex), DS(I).ProjectInfo.UnitSystem, P3.Soils, Gsc, DS(I), I, DS(I).UseCustomLineMode, False, Note1, SpacerLine, P3)
+                                                    Update_SupportDesign(TX, DS(I).Supports, DS(I).MyWall(DS(I).Supports(sp).WallIndex), P3.Borings(DS(I).BoringIndex), DS(I).ProjectInfo.UnitSystem, P3.Soils, Gsc, DS(I), I, DS(I).UseCustomLineMode, False, Note1, SpacerLine, P3)
                                                 End If
                                             Catch ex As Exception
 
