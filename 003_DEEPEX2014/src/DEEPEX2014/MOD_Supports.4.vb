@@ -59,6 +59,7 @@ Namespace DEEPEX2014
             ReDim Preserve MySP.VultR(N)
             ReDim Preserve MySP.uBottom(N)
             ReDim Preserve MySP.CapGEOcalc(N)
+            ReDim Preserve MySP.CapSTRcalc(N)
             ReDim Preserve MySP.Rnormal(N)
             ReDim Preserve MySP.MyXML(N)
             Dim i As Integer
