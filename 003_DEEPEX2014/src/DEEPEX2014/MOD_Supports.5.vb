@@ -74,12 +74,14 @@ Partial Module MOD_Supports
             If IsCodeSpecifiedLoadFactors = True Then
                 ' loads on wall are divided by design FS - this is because in the case of permanent and temporary 
                 ' loads, we do not design phi * DL + FS * LL but we design + phi * DL + phi * LL / FS instead
+                ' DesignFS_Anchors receives the temporary anchor factor and DesignFS_Strut the
+                ' permanent one (SetDesignFactorsForSupport's M_AnchT and M_AnchP).
                 If MySP.IsPermanent = False Then
                     FSanchor = DesignFS_Anchors
-                    Banchor = "* Support is permanent, code specified factor M_Anch = " & Math.Round(FSanchor, 3)
+                    Banchor = "* Support is temporary, code specified factor M_Anch = " & Math.Round(FSanchor, 3)
                 Else
                     FSanchor = DesignFS_Strut
-                    Banchor = "* Support is temporary, code specified factor M_Anch = " & Math.Round(FSanchor, 3)
+                    Banchor = "* Support is permanent, code specified factor M_Anch = " & Math.Round(FSanchor, 3)
                 End If
             End If
 
