@@ -392,7 +392,7 @@ Partial Module MOD_Supports
             If SP.MomentEffective = 0.0 Then
                 MF = 0
                 Mmax = 0
-                SP.VL(MyN) = (WD + SP.S * (SP.wL(MyN) - SP.uBottom(MyN)) * LU) / 2.0
+                SP.VL(MyN) = (WD + SP.S * (SP.wL(MyN) - SP.uBottom(MyN))) * LU / 2.0
                 SP.VR(MyN) = SP.VL(MyN)
                 VL = SP.VL(MyN) * FS
                 VR = VL
@@ -424,7 +424,7 @@ Partial Module MOD_Supports
                 If SP.MomentEffective = 0.0 Then
                     MF = 0
                     Mmax = 0
-                    SP.VL(MyN) = (WD + SP.S * (SP.wL(MyN) - SP.uBottom(MyN)) * LU) / 2.0
+                    SP.VL(MyN) = (WD + SP.S * (SP.wL(MyN) - SP.uBottom(MyN))) * LU / 2.0
                     SP.VR(MyN) = SP.VL(MyN)
                     VL = SP.VL(MyN) * FS
                     VR = VL
