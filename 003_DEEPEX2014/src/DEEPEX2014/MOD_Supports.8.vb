@@ -131,6 +131,7 @@ Partial Module MOD_Supports
 
             Dim I As Integer = -1
             For Each S0 As Support In sl
+                I += 1
                 S0.WriteToXML(w, I)
             Next
 
