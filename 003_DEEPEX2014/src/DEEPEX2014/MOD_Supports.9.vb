@@ -196,9 +196,9 @@ Partial Module MOD_Supports
             ' GetUpperBound fails.
             Dim ni As Integer = Me.IsActive.GetUpperBound(0)
             If Me.SoilReinfStageParam.Count - 1 < ni Then
-                ' The loop runs from Count - 1 to ni inclusive. For example, Count 2 and ni 3 run
-                ' 1 to 3 and add three default entries.
-                For i As Integer = Me.SoilReinfStageParam.Count - 1 To ni
+                ' The loop runs from Count to ni inclusive. For example, Count 2 and ni 3 run
+                ' 2 to 3 and add two default entries.
+                For i As Integer = Me.SoilReinfStageParam.Count To ni
                     Me.SoilReinfStageParam.Add(New SoilReinforcementStageParameters)
                 Next
             End If
