@@ -216,6 +216,7 @@ Partial Module MOD_Surcharges
             [iS] = CInt(st) : I = I + st.Length + 2
             ' Passes the stage upper bound read above, which is what Redimension expects for its
             ' second argument.
+            xA = Nothing : yA = Nothing : zA = Nothing
             Me.Redimension(nAxles, [iS])
             For k = 0 To iV
                 j = STR.IndexOf(DIVS, I)
@@ -270,6 +271,7 @@ Partial Module MOD_Surcharges
             ' A stage past the last stored one shows the vehicle as it stands in its final stage.
             nT = Math.Min(MyN, S.IsActive.GetUpperBound(0))
             If S.IsActive(nT) = False Then
+                bFillPattern.Dispose()
                 bFillPattern = New Drawing2D.HatchBrush(Drawing2D.HatchStyle.DottedDiamond, Color.LightGray, Color.Empty)
                 br.Color = Color.Black
                 myPen.Color = Color.LightGray
@@ -446,6 +448,12 @@ Partial Module MOD_Surcharges
                     Next k
                 End If
             Next j
+            bFillPattern.Dispose()
+            myPen.Dispose()
+            fnt.Dispose()
+            br.Dispose()
+            p.Dispose()
+            pt.Dispose()
 
         End Sub
     End Class
