@@ -27,6 +27,7 @@ Partial Module MOD_Surcharges
             ' negative MyN is not clamped.
             Ib = Math.Min(MyN, S.IsActive.GetUpperBound(0))
             If Not S.IsActive(Ib) Then
+                MyHatchBrush.Dispose()
                 MyHatchBrush = New System.Drawing.Drawing2D.HatchBrush(System.Drawing.Drawing2D.HatchStyle.DottedDiamond,
                                                                        System.Drawing.Color.LightGray, System.Drawing.Color.Empty)
                 MyBrush.Color = Color.Black '..for author
@@ -300,6 +301,13 @@ Partial Module MOD_Surcharges
                 End If
             Next
 
+            MyPath1.Dispose()
+            MyPath2.Dispose()
+            MyHatchBrush.Dispose()
+            MyBrush.Dispose()
+            MyPen.Dispose()
+            myfont.Dispose()
+
         End Sub
 
 
@@ -342,29 +350,28 @@ Partial Module MOD_Surcharges
             End Try
             '..round values
             If DoRound = True Then
-                Dim a, aa, b As Double
-                a = Math.Round(WheelDiameter, U.rL)
-                aa = Math.Round(WheelThick, U.rL)
-                b = Math.Round(Width, U.rL)
-                b = Math.Round(Height, U.rL)
-                b = Math.Round(Lend, U.rL)
-                b = Math.Round(Lstart, U.rL)
-                b = Math.Round(Ltract, U.rL)
-                b = Math.Round(Lfront, U.rL)
+                WheelDiameter = Math.Round(WheelDiameter, U.rL)
+                WheelThick = Math.Round(WheelThick, U.rL)
+                Width = Math.Round(Width, U.rL)
+                Height = Math.Round(Height, U.rL)
+                Lend = Math.Round(Lend, U.rL)
+                Lstart = Math.Round(Lstart, U.rL)
+                Ltract = Math.Round(Ltract, U.rL)
+                Lfront = Math.Round(Lfront, U.rL)
                 Try
                     For j = 0 To AxleLoad.GetUpperBound(0)
-                        b = Math.Round(AxleLoad(j), U.rF)
-                        b = Math.Round(AxleWidth(j), U.rL)
-                        b = Math.Round(AxleOffset(j), U.rL)
+                        AxleLoad(j) = Math.Round(AxleLoad(j), U.rF)
+                        AxleWidth(j) = Math.Round(AxleWidth(j), U.rL)
+                        AxleOffset(j) = Math.Round(AxleOffset(j), U.rL)
                     Next j
                 Catch ex As Exception
 
                 End Try
                 Try
                     For j = 0 To X.GetUpperBound(0)
-                        b = Math.Round(X(j), U.rL)
-                        b = Math.Round(Y(j), U.rL)
-                        b = Math.Round(Z(j), U.rL)
+                        X(j) = Math.Round(X(j), U.rL)
+                        Y(j) = Math.Round(Y(j), U.rL)
+                        Z(j) = Math.Round(Z(j), U.rL)
                     Next j
                 Catch ex As Exception
 
