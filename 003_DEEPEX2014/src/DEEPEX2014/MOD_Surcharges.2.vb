@@ -29,6 +29,7 @@ Partial Module MOD_Surcharges
         Dim i As Integer, ii As Integer, ix1 As Integer, ix2 As Integer, iy1 As Integer, iy2 As Integer, ixxx As Integer
         Dim PenS As New Pen(Drawing.Color.DimGray)
         Dim BrushS3 As New SolidBrush(Drawing.Color.Red)
+        Try
 
         Dim xscale As Double = MyG.ScaleX
         Dim yscale As Double = MyG.ScaleY
@@ -102,6 +103,10 @@ Partial Module MOD_Surcharges
 
 
         Next
+        Finally
+            PenS.Dispose()
+            BrushS3.Dispose()
+        End Try
     End Sub
 
     ''' <summary>
@@ -203,6 +208,7 @@ Partial Module MOD_Surcharges
                     Xval = xWa + DS.GetWallSection(Windex, P3).GetSectionWidth * Math.Cos(RAD(DS.AngleFromY))
                     ywa = ywa + DS.GetWallSection(Windex, P3).GetSectionWidth * Math.Sin(RAD(DS.AngleFromY))
                 End If
+                xWa = Xval
                 NCheck = 1
 
             End If
@@ -332,7 +338,6 @@ Partial Module MOD_Surcharges
             End If
 
 
-            If indexEl >= MyW.QpresI.GetUpperBound(0) Then Exit Sub
             If u2 <= MyW.RES.x Then
                 indexEl = MOD_Walls.Find_iAtEL(MyW, ELa)
                 Xval = MyW.RES.x
@@ -344,6 +349,7 @@ Partial Module MOD_Surcharges
                 NCheck = 1
 
             End If
+            If indexEl >= MyW.QpresI.GetUpperBound(0) Then Exit Sub
             Dim theta1 As Double = RAD(THETAdeg)
             LXL = MyW.QpresI.GetUpperBound(0) - indexEl
 
