@@ -216,7 +216,7 @@ Partial Module MOD_Surcharges
             Nload = -1
         End Try
 
-        If Nload < 0 Then Exit Sub
+        If Nload >= 0 Then
 
         Try
             For i = 0 To Nload
@@ -228,6 +228,7 @@ Partial Module MOD_Surcharges
             nct = nct
 
         End Try
+        End If
 
         ' This consumes the closing marker line.
         nct = e.IndexOf(vbCrLf, n)
@@ -317,6 +318,8 @@ Partial Module MOD_Surcharges
         ' An angle of pi/2 draws the leader vertically.
         DrawLeader(g, X2, Y2, Y * LenLine, Math.PI / 2 - alpha, ARROWlen, 0, S, pn, MyFont)
         DrawMark(g, X2, Y2, LS)
+        pn.Dispose()
+        pnRed.Dispose()
 
     End Sub
 
@@ -519,9 +522,9 @@ Partial Module MOD_Surcharges
                                 If DS.Staging(0).S(SoilCase1).SoilCode_Use = True Then   'Use soil code at stage
                                     Dim k1 As Integer = DS.Staging(0).S(SoilCase1).SoilCode_Index
                                     Dim k2 As Integer = DS.Staging(0).S(SoilCase1).SoilCode_Case
-                                    tempUserCode.S(0) = SoilCodes(k1).S(k2)
+                                    tempUserCode.S(0) = SoilCodes(k1).S(k2).Clone
                                 Else
-                                    If DS.Staging(0).S(0).UseMultipleCodes Then tempUserCode.S(0) = UserSoilCodes(0).S(0)
+                                    If DS.Staging(0).S(0).UseMultipleCodes Then tempUserCode.S(0) = UserSoilCodes(0).S(0).Clone
                                 End If
 
 
