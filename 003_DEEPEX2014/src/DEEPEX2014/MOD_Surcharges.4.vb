@@ -46,15 +46,15 @@ Partial Module MOD_Surcharges
         Dim V1 As Double
         Dim V2 As Double
         Dim Alim As Double = 100000.0#
-        ' InStep is ByRef and is overwritten here before any band counting, whatever the caller
-        ' passed in.
-        InStep = 0.25
+        ' InStep is ByRef. The default step is set here only when intervals are recomputed;
+        ' otherwise the caller's step is kept.
+        If CheckIntervalsB Then InStep = 0.25
         Dim transFactor As Double = 10.0#
         Dim desired_nIntervals As Integer = 20
         Dim nIntervalsMin As Integer = 4
         Dim n As Integer
 
-        If MyU = 2 Then
+        If MyU = 2 And CheckIntervalsB Then
             InStep = 5.0#
         End If
 
@@ -97,7 +97,7 @@ Partial Module MOD_Surcharges
                 End If
             Loop
         Else
-            ' Bands are counted between the caller's InMin and InMax, with the step set above.
+            ' Bands are counted between the caller's InMin and InMax, with the caller's step.
             n = 0
             For V1 = InMin To InMax Step InStep
                 n = n + 1
@@ -267,7 +267,7 @@ Partial Module MOD_Surcharges
             For J1 = 0 To U.GetUpperBound(0)
                 k = U(J1).IsActive.GetUpperBound(0)
                 If MyN1 > k Then Continue For
-                If U(J1).IsActive(k) = False Then
+                If U(J1).IsActive(MyN1) = False Then
                     Continue For
                 End If
 
@@ -708,7 +708,7 @@ Partial Module MOD_Surcharges
 
                 Select Case DS.OptUseDistributionSurchargeApproachLEM
                     Case UseDistributionSurchargeApproach.AREMA
-                        LF = LF * 1 / ST.mElasticLoads
+                        If k = 0 Then LF = LF * 1 / ST.mElasticLoads
                         Call CALC_PointLoadQx_AREMA(YY, Qx1, X1, Y1, EL, NuI, PP, 1.0#, a1, ybb2)
                         Call CALC_PointLoadQx_AREMA(YY, Qx2, X1, Y1, EL, NuJ, PP, 1.0#, a1, ybb2)
                     Case Else
