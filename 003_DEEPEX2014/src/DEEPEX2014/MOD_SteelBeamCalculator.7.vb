@@ -246,7 +246,7 @@ Partial Module MOD_SteelBeamCalculator
                     ele_name = "Examine compression flange local buckling per section F3 for compact web and non-compact or slender flanges."
                     MyCalc.Add("<row><c><x v='" & ele_name & "'/></c></row>")
 
-                    Dim lamda_f As Double = MyS.bf / (CONSTANT_2 * MyS.tf)
+                    Dim lamda_f As Double = bf_2tf
 
                     ele_name = GREEK_Lamda & "= bf/(2 tf)= " & Math.Round(lamda_f, 2)
                     MyCalc.Add("<row><c><x v='" & ele_name & "'/></c></row>")
