@@ -197,10 +197,9 @@ Partial Module MOD_SteelBeamCalculator
                     'Sect F 3-Compression Flange Local Buckling
                     StrTemp = "Examine compression flange local buckling per section F3 for compact web and non-compact or slender flanges."
                     MyCalc.Add("<row><c><x v='" & StrTemp & "'/></c></row>")
-                    ' Lamdaweb is reused to hold the flange ratio bf/(2 tf) from here on. For
-                    ' I-shapes (KL = 0.5) it equals Lamdaf; it is interpolated against the flange
-                    ' limits LamdaP and LamdaR.
-                    Lamdaweb = MyS.bf / (2 * MyS.tf)
+                    ' Lamdaweb is reused to hold the flange ratio Lamdaf from here on; it is
+                    ' interpolated against the flange limits LamdaP and LamdaR.
+                    Lamdaweb = Lamdaf
                     StrTemp = GREEK_Lamda & "= bf/(2 tf)= " & Math.Round(Lamdaweb, 2)
                     MyCalc.Add("<row><c><x v='" & StrTemp & "'/></c></row>")
                     'Fcr3
