@@ -3,8 +3,9 @@ Imports DEEPEX2014
 
 ''' <summary>
 ''' Steel section steps outside Eurocode: AISC compression of slender sections (pipes and wide
-''' flanges with a slender web), the weak-axis moment handed to the beam check, the HK 2021
-''' lateral torsional slenderness, the plastic modulus of a rectangle and a typed pipe size.
+''' flanges with a slender web), channel flange local buckling, the weak-axis moment handed to
+''' the beam check, the HK 2021 lateral torsional slenderness, the plastic modulus of a
+''' rectangle and a typed pipe size.
 ''' </summary>
 Public Class SteelBeamSectionTests
 
@@ -50,6 +51,25 @@ Public Class SteelBeamSectionTests
             W.Type = 0 : W.E = 29000 : W.Fy = 50 : W.D = 20 : W.k = 1 : W.tw = 0.4 : W.bf = 8 : W.tf = 0.5 : W.rX = 8 : W.rY = 2
             Assert.InRange(DesignCompression(code(0), code(1), W), E72(1.0, 2) - 0.001, E72(1.0, 2) + 0.001)
         Next
+    End Sub
+
+    <Fact>
+    Public Sub ChannelFlangeBucklingTakesItsClassifyingRatio()
+        ' Channel (Type 3), bf/tf = 3 / 0.25 = 12 between 0.38 and 1.0 (E/Fy)^0.5 = 9.15 and 24.08:
+        ' non-compact; Eq. F3-1 interpolates with 12, not bf/(2 tf) = 6 below the compact limit
+        Dim S As New MOD_SteelBeams.SteelBeam
+        With S
+            .Type = 3 : .E = 29000 : .Fy = 50 : .D = 8 : .bf = 3 : .tf = 0.25 : .tw = 0.3 : .T = 7
+            .Zxx = 10 : .Sxx = 8.5 : .rY = 0.8 : .Iyy = 1 : .Cw = 10 : .J = 0.1
+        End With
+        Dim B As New MOD_SteelBeams.Beam_Check
+        B.Lb = 1 : B.Cb = 1
+        Dim C As New MOD_SteelCodes.Steel_Code
+        C.RbX = 0.9
+        Dim Mn As Double = CDbl(Run("MuX_LRFD_13", {S, B, C, "", New List(Of String)}))
+        Dim lp As Double = 0.38 * Math.Sqrt(580.0), lr As Double = Math.Sqrt(580.0)
+        Dim expect As Double = 0.9 * (500 - (500 - 0.7 * 50 * 8.5) * (12 - lp) / (lr - lp)) / 12
+        Assert.InRange(Mn, expect - 0.001, expect + 0.001)
     End Sub
 
     <Fact>
