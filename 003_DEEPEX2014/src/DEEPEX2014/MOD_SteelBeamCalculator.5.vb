@@ -97,6 +97,7 @@ Partial Module MOD_SteelBeamCalculator
                     ' QA equals 1 at AAA ≈ 1.48 and falls linearly to 0 at 5.7. Example: h/tw =
                     ' 40, Fy = 50 and E = 29000 give AAA ≈ 1.66 and QA ≈ 0.958.
                     QA = (1 - (AAA / 5.7)) / (0.74)
+                    QA = Math.Min(Math.Max(QA, 0.0#), 1.0#)
                     Fcr = Fcr * QA
                     MyEQ = MyEQ & ", Slender section App. B5.1"
                 End If
@@ -216,12 +217,12 @@ Partial Module MOD_SteelBeamCalculator
                         FCRLTB = MyB.Cb * MyS.Sxx * MyS.rY * Bf3 / Mpx * Math.Sqrt(1.0# + Bf5)
                     End If
 
+                    MnFLB = Mpx - (Mpx - Lr) * (Bf1 - LTBBA) / (LTBB - LTBBA)
+
                     FCRLTBA = Bf2 + (LrA - Bf2) * (Mpx - MnFLB) / (Mpx - Lr)
                     _16_7FLTBCheck = FCRLTBA + (LrA - Bf2) * (MnFLB * (MyB.Cb - 1.0#) / (MyB.Cb * (Mpx - Lr)))
 
                     If _16_7FLTBCheck > LrA Then _16_7FLTBCheck = FCRLTB
-
-                    MnFLB = Mpx - (Mpx - Lr) * (Bf1 - LTBBA) / (LTBB - LTBBA)
 
                 End If
 
@@ -322,8 +323,8 @@ Partial Module MOD_SteelBeamCalculator
             If MyS.Type = 1 Or MyS.Type = 2 Then ' for pipe asd Hollow
                 ' typical pipe or tube of diamter D wall t
                 Bf1 = MyS.D / MyS.tP
-                LTBB = 0.0714 * MyS.E / MyS.Fy
-                LTBBA = 0.309 * MyS.E / MyS.Fy
+                LTBB = 0.309 * MyS.E / MyS.Fy
+                LTBBA = 0.0714 * MyS.E / MyS.Fy
                 Bf5 = 0.448 * MyS.E / MyS.Fy
                 If Bf1 > Bf5 Then
                     Mnx = 0.0
@@ -453,8 +454,8 @@ Partial Module MOD_SteelBeamCalculator
             If MyS.Type = 1 Or MyS.Type = 2 Then ' for pipe asd Hollow
                 ' typical pipe or tube of diamter D wall t
                 Bf1 = MyS.D / MyS.tP
-                Bf1Yy = 0.0714 * MyS.E / MyS.Fy
-                Bf1Yya = 0.309 * MyS.E / MyS.Fy
+                Bf1Yy = 0.309 * MyS.E / MyS.Fy
+                Bf1Yya = 0.0714 * MyS.E / MyS.Fy
                 Pa = 0.448 * MyS.E / MyS.Fy
                 If Bf1 > Pa Then
                     Myy = 0.0
