@@ -51,9 +51,9 @@ Partial Module MOD_SteelBeamCalculator
                 ' In both branches, Limit_Flange holds the flange lambda-p and Limit_Web holds the
                 ' flange lambda-r, not a web limit. F3-1, F4-13 and F5-8 reuse these two values
                 ' later, so their meaning here must stay the same.
-                If MyS.IsWelded = True Or MyS.IsCustom = True Then
+                If MyS.IsWelded = False And MyS.IsCustom = False Then
                     Limit_Flange = 0.38 * (MyS.E / MyS.Fy) ^ 0.5
-                    Limit_Web = 1 * (MyS.E / MyS.Fy) ^ 0.5 'Kc=1 for welded/plate sections
+                    Limit_Web = 1 * (MyS.E / MyS.Fy) ^ 0.5 'Kc=1 for rolled sections
                     MyMessage = GREEK_Lamda & "f= " & Math.Round(k_flange, 3) & "bf/tf= " & Math.Round(Lamda_Flange, 2)
                     MyXML.MyRow.Add("<row><c><x v='" & MyMessage & "'/></c></row>")
                     MyMessage = GREEK_Lamda & "p= 0.38(E/Fy)^0.5= " & Math.Round(Limit_Flange, 2)
@@ -100,7 +100,7 @@ Partial Module MOD_SteelBeamCalculator
                 ' compact and 137.3 for slender.
                 Limit_Web_p = 3.76 * Math.Sqrt(MyS.E / MyS.Fy)
                 Limit_Web_r = 5.7 * Math.Sqrt(MyS.E / MyS.Fy)
-                If Lamda_Web > Limit_Web_p And Lamda_Flange <= Limit_Web_r Then
+                If Lamda_Web > Limit_Web_p And Lamda_Web <= Limit_Web_r Then
                     WebType = 1
                     MyMessage = "Web is non-compact."
                 ElseIf Lamda_Web > Limit_Web_r Then
@@ -672,7 +672,7 @@ Partial Module MOD_SteelBeamCalculator
                         ' example above, the ratio falls 0.45 of the way between the limits.
                         Mn2 = (Phi1 - (Phi1 - MyS.Fy * MyS.Sxx) * (Lamda_Flange - Limit_Flange) / (Limit_Web - Limit_Flange)) 'EQ. F7-2
                         MyMessage = "Mn2= Mp - (Mp - Fy Sxx) * (Lamda - LamdaP) / (LamdaR - LamdaP) = " & Math.Round(Mn2, 3) & " EQ. F7-2"
-                        MyXML.MyRow.Add("<row><c>< x v='" & MyMessage & "'/></c></row>")
+                        MyXML.MyRow.Add("<row><c><x v='" & MyMessage & "'/></c></row>")
                         Mn2 = Math.Min(Phi1, Mn2)
                         If Mn2 < Mnx Then MyEQ = "AISC 360-22: EQ. F7-2 controls"
                         Mnx = Math.Min(Mn2, Mnx)
@@ -683,18 +683,18 @@ Partial Module MOD_SteelBeamCalculator
                         ' The effective width can never exceed the clear flange width.
                         Be = Math.Min(Be, Ch)
                         MyMessage = "be= 1.92 tf Sqrt(E/Fy)(1 - (0.38 / Lamda) Sqrt(E / MyS.Fy)) = " & Math.Round(Be, 3) & " inch Eq. F7-4 not greater b Table 4.1"
-                        MyXML.MyRow.Add("<row><c>< x v='" & MyMessage & "'/></c></row>")
+                        MyXML.MyRow.Add("<row><c><x v='" & MyMessage & "'/></c></row>")
                         ' This approximates the lost flange strip as an area at a fixed lever arm
                         ' from the axis. Se is then measured at the extreme fiber, 0.5 D.
                         Ixx_m = MyS.tf * (MyS.bf - Be) * ((0.5 * (MyS.D - 0.5 * MyS.tf)) ^ 2)
                         MyMessage = "reduction in compression flange Ixx.m = tf (bf - be)(0.5 * (D - 0.5tf)) ^ 2= " & Math.Round(Ixx_m, 3) & " in4"
-                        MyXML.MyRow.Add("<row><c>< x v='" & MyMessage & "'/></c></row>")
+                        MyXML.MyRow.Add("<row><c><x v='" & MyMessage & "'/></c></row>")
                         Se_xx = (MyS.Ixx - Ixx_m) / (0.5 * MyS.D)
                         MyMessage = "Se.xx= (Ixx - Ixx.m)/0.5D = " & Math.Round(Se_xx, 3) & " in3 approximate"
                         Mn2 = MyS.Fy * Se_xx 'EQ. F7-3
                         ' The effective-section moment is capped at My.
                         Mn2 = Math.Min(Mn2, Phi1a)
-                        MyXML.MyRow.Add("<row><c>< x v='" & MyMessage & "'/></c></row>")
+                        MyXML.MyRow.Add("<row><c><x v='" & MyMessage & "'/></c></row>")
                         If Mn2 < Mnx Then MyEQ = "AISC 360-22: EQ. F7-3, F7-4"
                         Mnx = Math.Min(Mn2, Mnx)
 
@@ -719,7 +719,7 @@ Partial Module MOD_SteelBeamCalculator
                     Case 1
                         Mn3 = Phi1 - (Phi1 - Phi1a) * (Lamda_Web - Limit_Web) / (Limit_Flange - Limit_Web) 'EQ. F7-3
                         MyMessage = "Mn3= Mp - (Mp - Fy Sxx) * (Lamdaw - LamdaPW) / (LamdaRW - LamdaPW) = " & Math.Round(Mn3, 3) & " EQ. F7-3"
-                        MyXML.MyRow.Add("<row><c>< x v='" & MyMessage & "'/></c></row>")
+                        MyXML.MyRow.Add("<row><c><x v='" & MyMessage & "'/></c></row>")
                         Mn3 = Math.Min(Mn3, Phi1)
                         If Mn3 < Mnx Then
                             MyEQ = "AISC 360-22: F7-6 web local buckling controls"
@@ -747,11 +747,11 @@ Partial Module MOD_SteelBeamCalculator
                 Dim Lp, Lr As Double
                 ' In this block, Lp and Lt are in inches, and Lr holds Lb in inches, not a
                 ' limiting length.
-                Lp = 0.13 * MyS.E * MyS.rY * Math.Sqrt(MyS.J * MyS.A / Phi1) 'EQ F7-8
+                Lp = 0.13 * MyS.E * MyS.rY * Math.Sqrt(MyS.J * MyS.A) / Phi1 'EQ F7-8
                 Lr = MyB.Lb * 12
                 If Lr > Lp Then
                     Dim Lt As Double
-                    Lt = 2 * MyS.E * MyS.rY * Math.Sqrt(MyS.J * MyS.A / (0.7 * MyS.Fy * MyS.Sxx)) 'EQ F7-9
+                    Lt = 2 * MyS.E * MyS.rY * Math.Sqrt(MyS.J * MyS.A) / (0.7 * MyS.Fy * MyS.Sxx) 'EQ F7-9
                     If Lr > Lt Then
                         Dim Ph11 As Double
                         Ph11 = 2 * MyS.E * MyB.Cb * Math.Sqrt(MyS.J * MyS.A) / (Lr / MyS.rY) 'EQ F7-9
