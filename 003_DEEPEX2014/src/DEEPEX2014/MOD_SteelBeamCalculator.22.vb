@@ -91,7 +91,7 @@ Partial Module MOD_SteelBeamCalculator
             ElseIf cMyC > Lim_2F And cMyC <= Lim_3F Then
                 ClassDone = 3
                 MyCalc.Add_SimpleText("Flange C/T between class 2 and 3 limits. Flange classified for axial and bending as Class 3")
-            ElseIf cMyC > Lim_3F Then
+            ElseIf cMyC > Lim_2F And cMyC > Lim_3F Then
                 ClassDone = 4
                 MyCalc.Add_SimpleText("Flange C/T greater than class 3 limit. Flange classified for axial and bending as Class 4")
             Else
