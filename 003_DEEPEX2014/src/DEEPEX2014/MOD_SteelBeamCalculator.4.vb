@@ -179,6 +179,7 @@ Partial Module MOD_SteelBeamCalculator
                     Dim lamdax As Double, Qs As Double
                     lamdax = (MyS.D - 2 * MyS.k) / MyS.tw * Sqrt(MyS.Fy / MyS.E)
                     Qs = (1 - lamdax / 5.7) / (0.74)  'Table B5.1 (must be between 0.6 - 0.9
+                    Qs = Math.Min(Math.Max(Qs, 0.0#), 1.0#)
                     ' Qs scales the already chosen critical stress, and the note is appended, not
                     ' replaced, so the report shows both the equation and the slender reduction.
                     Fcr = Fcr * Qs
