@@ -413,6 +413,9 @@ Partial Module MOD_SteelBeams
                 End If
             End If
         End If
+        ' A zero diameter step would likewise never advance the diameter loops, so the range is
+        ' covered from Dmin to Dmax in one step instead.
+        If DR = 0 Then DR = Math.Max(Dmax - Dmin, DT)
 
         ' This first pass only counts candidates so the arrays can be sized. The filling pass
         ' below must use the same loop bounds, steps and slenderness filter, or D can run past B.
