@@ -262,7 +262,7 @@ Partial Module MOD_SteelBeamCalculator
                 'lateral torsial buckling F7-10 n Plastic
                 'use L = Lb in inch
                 'F7-9
-                Mnc2 = 0.13 * MyS.E * MyS.rX * Math.Sqrt(MyS.J * MyS.A / Mnc)
+                Mnc2 = 0.13 * MyS.E * MyS.rX * Math.Sqrt(MyS.J * MyS.A) / Mnc
                 ' From here be no longer holds an effective width. It is the unbraced length in
                 ' inches, the lesser of Lb and Ly (given in feet) times 12; for example, Lb = 10
                 ' ft and Ly = 8 ft give 96 in. Mnc2 holds the plastic length limit and Fcr the
@@ -270,7 +270,7 @@ Partial Module MOD_SteelBeamCalculator
                 be = (Math.Min(MyB.Lb * 12.0#, MyB.Ly * 12.0#))
                 ' Up to the plastic length there is no lateral-torsional reduction.
                 If be > Mnc2 Then
-                    Fcr = 2.0# * MyS.E * MyS.rX * Math.Sqrt(MyS.J * MyS.A / (0.7 * MyS.Fy * MyS.Sxx))
+                    Fcr = 2.0# * MyS.E * MyS.rX * Math.Sqrt(MyS.J * MyS.A) / (0.7 * MyS.Fy * MyS.Sxx)
                     If be > Fcr Then
                         Mnc = 2.0# * MyS.E * MyB.Cb * Math.Sqrt(MyS.J * MyS.A) / (be / MyS.rY)
                         If Mnc < MuY_AISC_360_22 Then
