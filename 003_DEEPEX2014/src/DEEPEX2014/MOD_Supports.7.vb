@@ -56,6 +56,8 @@ Partial Module MOD_Supports
                         uBottom(j) = uBottom(k)
                         CapGEOcalc(j) = CapGEOcalc(k)
                         CapSTRcalc(j) = CapSTRcalc(k)
+                        MSE_DirectFSsliding(j) = MSE_DirectFSsliding(k)
+                        MSE_Eccentricity(j) = MSE_Eccentricity(k)
                     Catch ex As Exception
 
                     End Try
@@ -265,6 +267,7 @@ Partial Module MOD_Supports
                     'set values to results
 
                     SetBaseSlabDisplacementsStage(BaseSlabResults, BaseSlabResults.RES(k), EIval, ML(k), MR(k), Lsup, DS.ProjectInfo)
+                    kSub = ReturnBaseSubgradeModulus(k, DS, MySoils, Slabs, P3.Borings, P3)
                     SetBaseSlabReactionPressuresStage(BaseSlabResults, BaseSlabResults.RES(k), kSub, DS.ProjectInfo)
                     ' The net added reaction is the slab weight per unit width plus wL(k), less
                     ' uBottom(k).
