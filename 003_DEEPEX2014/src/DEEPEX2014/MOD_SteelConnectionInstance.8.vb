@@ -500,8 +500,8 @@ Partial Module MOD_SteelConnectionInstance
                     ' reused stiffener.
                     ST.Path.Clear()
                     ' N1 and N2 are the midpoints of the quad's two short sides.
-                    ST.N1 = NODE3D.NodeMiddle(WALEWEB(0), WALEWEB(3))
-                    ST.N2 = NODE3D.NodeMiddle(WALEWEB(1), WALEWEB(2)) 'this is used in the setweld drawing routines
+                    ST.N1 = If(I Mod 2 = 1, NODE3D.NodeMiddle(WALE2WEB(0), WALE2WEB(3)), NODE3D.NodeMiddle(WALEWEB(0), WALEWEB(3)))
+                    ST.N2 = If(I Mod 2 = 1, NODE3D.NodeMiddle(WALE2WEB(1), WALE2WEB(2)), NODE3D.NodeMiddle(WALEWEB(1), WALEWEB(2))) 'this is used in the setweld drawing routines
                     ' Width and height are recomputed on every run, even for stiffeners that
                     ' already existed.
                     ST.Width = L2_W
