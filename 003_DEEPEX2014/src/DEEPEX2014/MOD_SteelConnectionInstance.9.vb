@@ -193,7 +193,7 @@ Partial Module MOD_SteelConnectionInstance
             ' The outline is built around the origin with X across the plate thickness. It runs
             ' from one flange thickness below the origin to the depth less one flange, skewed by
             ' AngHOR.
-            DrawMock1.Add(New MOD_RC_Slab.Node3D With {.X = 0 + t1 * Sin(AngHOR), .Y = 0 - t1, .Z = W1.Z})
+            DrawMock1.Add(New MOD_RC_Slab.Node3D With {.X = 0 + t1 / Abs(Cos(AngHOR)) * Sin(AngHOR), .Y = 0 - t1 / Abs(Cos(AngHOR)) * Cos(AngHOR), .Z = W1.Z})
             DrawMock1.Add(New MOD_RC_Slab.Node3D With {.X = 0 + c1 * Sin(AngHOR), .Y = 0 - c1 * Cos(AngHOR), .Z = W1.Z}) 'TOP
             DrawMock1.Add(New MOD_RC_Slab.Node3D With {.X = DrawMock1(1).X + d2, .Y = DrawMock1(1).Y, .Z = W1.Z})
             DrawMock1.Add(New MOD_RC_Slab.Node3D With {.X = DrawMock1(0).X + d2, .Y = DrawMock1(0).Y, .Z = W1.Z})
