@@ -462,6 +462,7 @@ EXITOPT:
                     DrawWeld(CW, IsActive, g, MyG, Xo, Yo, WL, STRUT_WELD_COLOR)
                     GRP.AddPath(WL, False)
                 End If
+                WL.Dispose()
 
             Next
             For Each CW In C.ConnectorWelds
@@ -471,6 +472,7 @@ EXITOPT:
                     DrawWeld(CW, IsActive, g, MyG, Xo, Yo, Wl, STUB_WELD_COLOR)
                     GRP.AddPath(Wl, False)
                 End If
+                Wl.Dispose()
 
             Next
 
