@@ -440,6 +440,8 @@ Partial Module MOD_SubwayAlignment
             ' was.
             MyPath.Widen(Mypen)
             MyDetect.GRP.AddPath(MyPath, True)
+            Mypen.Dispose()
+            MyPath.Dispose()
 L0:
         End Sub
 
