@@ -430,6 +430,7 @@ Partial Module MOD_Surcharges
             Else
                 ' Inactive stages are drawn grey; of the two label colours set below, the second
                 ' wins.
+                Hb.Dispose()
                 Hb = New Drawing2D.HatchBrush(Drawing2D.HatchStyle.Percent50, Color.LightGray, Color.Empty)
                 b.Color = Color.Black
                 p.Color = Color.LightGray
@@ -456,7 +457,11 @@ Partial Module MOD_Surcharges
             g.DrawPath(p, gp)
             s1 = S.Name & " P=" & CStr(Math.Round(S.Pz(MyN), 2)) & " " & MyI.UnitF
             g.DrawString(s1, myF, b, Xi + 1, Yi + 4)
-
+            Hb.Dispose()
+            p.Dispose()
+            myF.Dispose()
+            b.Dispose()
+            gp.Dispose()
 
         End Sub
         Public Sub Modify_Units(ByRef U As UnitConversion, DoRound As Boolean)
