@@ -611,6 +611,7 @@ Partial Public Module MOD_Surcharges
         Dim lenL As Integer = 8
         Dim MyP As New Drawing.Pen(Drawing.Color.DimGray)
         Dim MyB As New Drawing.SolidBrush(Drawing.Color.Red)
+        Try
         Dim ZoomX As Double = MyG.ScaleX
         Dim Zoomy As Double = MyG.ScaleY
         Dim Ipoint As Boolean
@@ -766,6 +767,10 @@ Partial Public Module MOD_Surcharges
         Next i
 
         Return True
+        Finally
+            MyP.Dispose()
+            MyB.Dispose()
+        End Try
 
     End Function
 End Module
