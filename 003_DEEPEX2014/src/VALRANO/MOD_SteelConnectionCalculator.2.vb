@@ -78,8 +78,8 @@ Partial Module MOD_SteelConnectionCalculator
                         Else
                             Rcalc = 0.75 * (0.6 * MyPlateFu * MyAvailT + MyPlateFy * MyBminusT) / (I * J)
                         End If
+                        If (Rcalc < Rtot) Then Rtot = Rcalc
                     Next J
-                    If (Rcalc < Rtot) Then Rtot = Rcalc
                 Next I
             End If
 
@@ -96,8 +96,8 @@ Partial Module MOD_SteelConnectionCalculator
                         Else
                             Rcalc = 0.75 * (0.6 * MyPlateFu * MyAvailT + MyPlateFy * MyBminusT) / (I * J)
                         End If
+                        If (Rcalc < Rtot) Then Rtot = Rcalc
                     Next J
-                    If (Rcalc < Rtot) Then Rtot = Rcalc
                 Next
             End If
             If Rx > 0 And Ry > 0 Then
@@ -111,8 +111,8 @@ Partial Module MOD_SteelConnectionCalculator
                         ' 0.6375 is 0.75 * 0.85.
                         PhiVnRN = 0.6375 * MyPlateFu * (MyAvailT + MyTension) / (I * J)
                         Rcalc = Math.Min(PhiVn, PhiVnRN)
+                        If (Rcalc < Rtot) Then Rtot = Rcalc
                     Next J
-                    If (Rcalc < Rtot) Then Rtot = Rcalc
                 Next
             End If
             If (Rx > 0 And Ry = 0) Then Rtot = Math.Min(Rtot, MyBearB)
@@ -169,10 +169,9 @@ Partial Module MOD_SteelConnectionCalculator
                 ' Diameters run from 0.75 to 1.5 in by eighths. If none passes, MyBoltD stays at
                 ' 1.5 and the last warning is kept.
                 MyBoltD = 0.75 + I * 0.125
-                ' MyBoltDx is the trial plate thickness and goes in as MyT. MyBf1 fills both the
-                ' MyBlimit and MyBf1 slots, so the check's limit is always the flange width.
-                Check8TensionBasePlateBoltsLRFD(C, MyBoltD, MyBoltType, MyWBoff, MyBBoff, MyW, MyB, MyBoltDx, MyPlateFy, MyBf1, MyD1, MyTf1, MyBf1, MyTw1, MyTweld, MyMxx:=MyMxx, MyMyy:=MyMyy, MyVxx:=MyVxx, MyVyy:=MyVyy, MyP:=MyP, MyStrutFy:=MyStrutFy, RES:=RES)
-                If C.BasePlate.OK Then
+                ' MyBoltDx is the trial plate thickness and goes in as MyT.
+                Check8TensionBasePlateBoltsLRFD(C, MyBoltD, MyBoltType, MyWBoff, MyBBoff, MyW, MyB, MyBoltDx, MyPlateFy, MyBlimit, MyD1, MyTf1, MyBf1, MyTw1, MyTweld, MyMxx:=MyMxx, MyMyy:=MyMyy, MyVxx:=MyVxx, MyVyy:=MyVyy, MyP:=MyP, MyStrutFy:=MyStrutFy, RES:=RES)
+                If RES.BasePlateRes.BoltShearStress <= RES.BasePlateRes.BoltShearStressMax AndAlso RES.BasePlateRes.BoltTensionStress <= RES.BasePlateRes.BoltTensionStressMax Then
                     WRNG2 = "NOTE: Autodesign for Base Plate Bolts converged. Bolts " & WRNG5 & ",Diameter= " & CStr(MyBoltD) & " in. "
                     WRNG2 = WRNG2 & vbCrLf
                     I = 7
@@ -186,7 +185,7 @@ Partial Module MOD_SteelConnectionCalculator
             ' loop above.
             For I = 0 To 10
                 MyBoltDx = 0.5 + 0.25 * I
-                Check8TensionBasePlateBoltsLRFD(C, MyBoltD, MyBoltType, MyWBoff, MyBBoff, MyW, MyB, MyBoltDx, MyPlateFy, MyBf1, MyD1, MyTf1, MyBf1, MyTw1, MyTweld, MyMxx:=MyMxx, MyMyy:=MyMyy, MyVxx:=MyVxx, MyVyy:=MyVyy, MyP:=MyP, MyStrutFy:=MyStrutFy, RES:=RES)
+                Check8TensionBasePlateBoltsLRFD(C, MyBoltD, MyBoltType, MyWBoff, MyBBoff, MyW, MyB, MyBoltDx, MyPlateFy, MyBlimit, MyD1, MyTf1, MyBf1, MyTw1, MyTweld, MyMxx:=MyMxx, MyMyy:=MyMyy, MyVxx:=MyVxx, MyVyy:=MyVyy, MyP:=MyP, MyStrutFy:=MyStrutFy, RES:=RES)
                 If C.BasePlate.OK Then
                     WRNG3 = "NOTE: Autodesign for Baseplate Thickness Converged. Plate Thickness=" & CStr(MyBoltDx) & " in."
                     WRNG3 = WRNG3 & vbCrLf
@@ -214,7 +213,7 @@ Partial Module MOD_SteelConnectionCalculator
                     ' The thickness grows from where the previous loop stopped, by at most nine
                     ' quarter-inch steps.
                     MyBoltDx = MyBoltDx + 0.25
-                    Check8TensionBasePlateBoltsLRFD(C, MyBoltD, MyBoltType, MyWBoff, MyBBoff, MyW, MyB, MyBoltDx, MyPlateFy, MyBf1, MyD1, MyTf1, MyBf1, MyTw1, MyTweld, MyMxx:=MyMxx, MyMyy:=MyMyy, MyVxx:=MyVxx, MyVyy:=MyVyy, MyP:=MyP, MyStrutFy:=MyStrutFy, RES:=RES)
+                    Check8TensionBasePlateBoltsLRFD(C, MyBoltD, MyBoltType, MyWBoff, MyBBoff, MyW, MyB, MyBoltDx, MyPlateFy, MyBlimit, MyD1, MyTf1, MyBf1, MyTw1, MyTweld, MyMxx:=MyMxx, MyMyy:=MyMyy, MyVxx:=MyVxx, MyVyy:=MyVyy, MyP:=MyP, MyStrutFy:=MyStrutFy, RES:=RES)
                     If C.BasePlate.ShearOK = True Then
                         SHRWRN = ""
                         I = 9
@@ -227,9 +226,8 @@ Partial Module MOD_SteelConnectionCalculator
             RES.TextWarnings.Add(WRNG1)
             C.BasePlate.T = MyBoltDx
             C.BasePlate.BoltD = MyBoltD
-            ' The final check runs after the summary warning, so its notes follow it, and it
-            ' resets RES.TweldsMin.
-            Check8TensionBasePlateBoltsLRFD(C, MyBoltD, MyBoltType, MyWBoff, MyBBoff, MyW, MyB, MyBoltDx, MyPlateFy, MyBf1, MyD1, MyTf1, MyBf1, MyTw1, MyTweld, MyMxx:=MyMxx, MyMyy:=MyMyy, MyVxx:=MyVxx, MyVyy:=MyVyy, MyP:=MyP, MyStrutFy:=MyStrutFy, RES:=RES)
+            ' The final check runs after the summary warning, so its notes follow it.
+            Check8TensionBasePlateBoltsLRFD(C, MyBoltD, MyBoltType, MyWBoff, MyBBoff, MyW, MyB, MyBoltDx, MyPlateFy, MyBlimit, MyD1, MyTf1, MyBf1, MyTw1, MyTweld, MyMxx:=MyMxx, MyMyy:=MyMyy, MyVxx:=MyVxx, MyVyy:=MyVyy, MyP:=MyP, MyStrutFy:=MyStrutFy, RES:=RES)
             ' The bearing length is the flange thickness plus the chosen plate thickness.
             RES.Nbear = MyTf1 + MyBoltDx
         End Sub
@@ -322,8 +320,8 @@ Partial Module MOD_SteelConnectionCalculator
             t = Math.Max(t, 0.5)
             If MyD1 > 14 Then t = 1.1 * t
             ' This overwrites the OK flag set by the bolt checks above, so after this sub
-            ' C.BasePlate.OK holds only the plate thickness result, and the autodesign loops stop
-            ' on that.
+            ' C.BasePlate.OK holds only the plate thickness result, and the autodesign thickness
+            ' loop stops on that; the bolt loop reads the bolt stresses in RES instead.
             If t <= MyT Then
                 C.BasePlate.OK = True
                 RES.TextWarnings.Add("NOTE: End Plate Adequate, Thickness= " & CStr(Math.Round(MyT, 3)) & " in >= Required Thickness= " & CStr(Math.Round(t, 3)) & "in.")
@@ -338,7 +336,7 @@ Partial Module MOD_SteelConnectionCalculator
             If C.tWelds < Rweld4 Then
                 RES.TextWarnings.Add("WARNING: Existing Welds: " & CStr(Math.Round(C.tWelds, 4)) & " in from Strut to End Plate must develop at least 60% of Web Strength. Min weld size= " & CStr(Rweld4) & " in.")
             End If
-            RES.TweldsMin = Rweld4
+            RES.TweldsMin = Math.Max(RES.TweldsMin, Rweld4)
             Dim MySHEAR As Double
             MySHEAR = (MyVxx ^ 2 + MyVyy ^ 2) ^ 0.5
             Dim Rs As Double
@@ -374,14 +372,13 @@ Partial Module MOD_SteelConnectionCalculator
 
             RES.BasePlateRes.BoltBearing = MySHEAR
             RES.BasePlateRes.BoltBearingMax = Rba
-            ' This overwrites ShearOK from the plate shear check above, so ShearOK ends as the
-            ' bearing result alone.
+            ' A bearing failure clears ShearOK from the plate shear check above, so ShearOK
+            ' ends as the result of both checks.
             If Rba < MySHEAR Then
                 RES.TextWarnings.Add("WARNING: End Plate Not Good. Extreme Bearing Force from Bolts= " & CStr(Math.Round(MySHEAR, 2)) & " k/ Bolt < Allowable Bear = " & CStr(Math.Round(Rba, 2)) & " k/ Bolt.")
                 C.BasePlate.ShearOK = False
             Else
                 RES.TextWarnings.Add("NOTE: Extreme Bearing Force at End Plate from Bolts= " & CStr(Math.Round(MySHEAR, 2)) & " k/ Bolt >= Allowable Bear = " & CStr(Math.Round(Rba, 2)) & " k/ Bolt.")
-                C.BasePlate.ShearOK = True
             End If
         End Sub
         ''' <summary>
@@ -434,8 +431,8 @@ Partial Module MOD_SteelConnectionCalculator
                         Else
                             Rcalc = 0.75 * (0.6 * MyPlateFu * MyAvailT + MyPlateFy * MyBminusT) / (I * J)
                         End If
+                        If (Rcalc < Rtot) Then Rtot = Rcalc
                     Next J
-                    If (Rcalc < Rtot) Then Rtot = Rcalc
                 Next I
             End If
 
@@ -452,8 +449,8 @@ Partial Module MOD_SteelConnectionCalculator
                         Else
                             Rcalc = 0.75 * (0.6 * MyPlateFu * MyAvailT + MyPlateFy * MyBminusT) / (I * J)
                         End If
+                        If (Rcalc < Rtot) Then Rtot = Rcalc
                     Next J
-                    If (Rcalc < Rtot) Then Rtot = Rcalc
                 Next
             End If
             If Rx > 0 And Ry > 0 Then
@@ -466,8 +463,8 @@ Partial Module MOD_SteelConnectionCalculator
                         PhiVn = 0.75 * 0.6 * MyPlateFy * (MyWminusT + MyWminusT) / (I * J)
                         PhiVnRN = 0.6375 * MyPlateFu * (MyAvailT + MyTension) / (I * J)
                         Rcalc = Math.Min(PhiVn, PhiVnRN)
+                        If (Rcalc < Rtot) Then Rtot = Rcalc
                     Next J
-                    If (Rcalc < Rtot) Then Rtot = Rcalc
                 Next
             End If
             If (Rx > 0 And Ry = 0) Then Rtot = Math.Min(Rtot, MyBearB)
