@@ -275,6 +275,8 @@ Partial Module MOD_SteelConnectionCalculator
 
             'COMPUTE MAX AND MIN PLATE SIZES
             EndPlateSizeLimits(C)
+            MyW = C.BasePlate.W
+            MyB = C.BasePlate.B
 
             'CYCLE THROUGH VARIOUS WELD SIZES UNTIL THE END PLATE WELD SIZE PASSES THE DESIGN.
             'THEN CYCLE THROUGH VARIOUS END PLATE THICKNESSES UNTIL ONE OF THEM PASSES.
