@@ -509,7 +509,7 @@ Partial Module MOD_SteelConnectionCalculator
             fv1 = FshearPlateWeld(MyVxx, MyVyy, MyW, MyB, Tf, MyTweld)
             'comput the axial stress in the welds
             If MyP < 0.0 Then
-                Mb = Math.Abs(MyP)
+                Mb = Math.Abs(MyP) / ((Min(MyB, Tf) + MyW) * 2 * MyTweld)
             Else
                 Mb = 0.0
             End If
