@@ -31,6 +31,7 @@ Partial Module MOD_SteelConnectionCalculator
                 ' Required area at 0.6 Fy. Example: Preq = 54, Fy = 36 gives 54 / 21.6 = 2.5 in^2.
                 RES.StiffStageSummary.AstMin = Preq / (0.6 * FY)
                 Hstiff = C.Stiffener.Height
+                If Not RES.UseStiffeners Then Hstiff = (C.Beam.bf - C.Beam.tw) / 2
 
                 ' The area is shared by two plates of height Hstiff; with H = 4 in, t = 2.5 / 8 =
                 ' 0.3125 in.
