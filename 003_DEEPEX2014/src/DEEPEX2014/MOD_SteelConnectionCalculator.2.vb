@@ -410,7 +410,7 @@ WeldFinal:
             DPt(1) = C.Strut.tw / (2 * Bm)
             DPt(2) = DPt(1)
             DPt(3) = DPt(1)
-            DPt(4) = LW / (2 * Bm)
+            DPt(4) = LW / 2
             DPt(5) = C.Strut.bf / (2 * Bm)
             DPt(6) = DPt(5)
             DPt(7) = DPt(4)
@@ -451,7 +451,7 @@ WeldFinal:
                 DP(2) = Min(DP(2), DPx)
 
                 For i = 1 To 12 'Flanges Deselected due to weld g
-                    If i = 4 Or i = 11 Then i = i + 1
+                    If i = 4 Or i = 10 Then i = i + 1
                     If C.UseWelds(i) Then
                         RES.TextWarnings.Add("NOTE: All Flange Welds are automatically deselected.")
                         i = 12
