@@ -394,17 +394,6 @@ Partial Public Module MOD_SteelBeams
         Dim tSteelBeam As New SteelBeam
         Dim l As Integer
 
-        Dim tFT As Double = 1
-        ' This starting factor depends only on ReadMetricDB and MyU; each row resets it below. A
-        ' metric file with MyU = 1 gives 0.3048, and an imperial file with any other MyU gives 1 /
-        ' 0.3048.
-        If ReadMetricDB Then
-            If MyU = 1 Then tFT = 0.3048
-        Else
-            If MyU <> 1 Then tFT = 1.0 / 0.3048
-        End If
-
-
         BM_L = Nothing
         BM_D = Nothing
         BM_W = Nothing
@@ -516,7 +505,7 @@ Partial Public Module MOD_SteelBeams
 
                             Dim pf As Double = 12
                             If l <> 1 Then pf = 100
-                            tFT = 1
+                            Dim tFT As Double = 1
                             If l <> 1 And MyU = 1 Then tFT = 0.3048
                             If l = 1 And MyU <> 1 Then tFT = 1.0 / 0.3048
                             ' KL/r uses the section's rX and rY as read from the file, before any
