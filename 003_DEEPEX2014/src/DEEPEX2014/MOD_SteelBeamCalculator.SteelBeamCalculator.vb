@@ -138,18 +138,16 @@ L0:
             T(3) = "c"
             T(4) = "d"
 
-            Dim tf0s, tf0, fsyb As Double
+            Dim tf0s, fsyb As Double
 
             tf0s = 4
-            tf0 = 10
 
             If Not MyI.UnitSystem = 2 Then
-                ' The thickness limits are given for unit system 2 (entry 1 of UnitConvert). Other
-                ' systems scale them by the ratio of the length factors.
+                ' The thickness limit is given for unit system 2 (entry 1 of UnitConvert). Other
+                ' systems scale it by the ratio of the length factors.
                 fsyb = UnitConvert(1).Dx / UnitConvert(MyI.UnitSystem - 1).Dx
 
                 tf0s *= fsyb
-                tf0 *= fsyb
 
             End If
 
