@@ -92,7 +92,7 @@ Public Class SteelBeamSectionTests
                 .Lx = 10 : .Ly = 10 : .Lb = 10 : .Ltotal = 10 : .Kx = 1 : .Ky = 1 : .Cb = 1 : .CmX = 0.85 : .CmY = 0.85
             End With
             Dim a() As Object = {S, C(0), B, 10.0, 1, 20.0, Myy, False, 0, New MOD_XmlResults.MyXML_Result, 5.0, MyI, 0.0, Nothing}
-            Calc.GetMethod("Mall_SteelBeam").Invoke(Activator.CreateInstance(Calc), a)
+            Run("Mall_SteelBeam", a)
             Check.Add(CType(a(2), MOD_SteelBeams.Beam_Check).StressCheck)
         Next
         ' fby = 40 x 12 / 49.9 = 9.6 ksi adds about 9.6 / 37.5 = 0.26 to the ratio
