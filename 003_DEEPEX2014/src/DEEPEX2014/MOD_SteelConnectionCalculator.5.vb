@@ -375,10 +375,11 @@ Partial Friend Module MOD_SteelConnectionCalculator
 
 					bfStrut = Math.Min(bfStrut, C.Beam.bf)
 
+				Else
+					bfStrut = C.Beam.bf
 				End If
 
 				' Height is a third of the strut bearing width minus half the web.
-				If C.BasePlateExists Then bfStrut = C.Beam.bf
 				Hreq = bfStrut / 3 - C.Beam.tw / 2
 				C.Stiffener.Height = Hreq
 
@@ -643,9 +644,10 @@ Partial Friend Module MOD_SteelConnectionCalculator
 
 					bfStrut = Math.Min(bfStrut, C.Beam.bf)
 
+				Else
+					bfStrut = C.Beam.bf
 				End If
 
-				If C.BasePlateExists Then bfStrut = C.Beam.bf
 				Hreq = bfStrut / 3 - C.Beam.tw / 2
 				C.Stiffener.Height = Hreq
 
