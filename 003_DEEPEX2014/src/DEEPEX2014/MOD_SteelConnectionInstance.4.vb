@@ -138,13 +138,7 @@ Partial Module MOD_SteelConnectionInstance
                                 CL.RemoveAt(i)
                                 Continue For
                             Else
-                                If WL.WalerSectionType = eWalerType.WALER Then
-                                    Select Case WL.WalerSectionType
-                                        Case eWalerType.BRACE, eWalerType.HSUB, eWalerType.VSUB
-                                            CL.RemoveAt(i)
-                                            Continue For
-                                    End Select
-                                Else
+                                If WL.WalerSectionType <> eWalerType.WALER Then
                                     CL.RemoveAt(i)
                                     Continue For
                                 End If
@@ -156,13 +150,7 @@ Partial Module MOD_SteelConnectionInstance
                                 CL.RemoveAt(i)
                                 Continue For
                             Else
-                                If WL.WalerSectionType = eWalerType.WALER Then
-                                    Select Case WL.WalerSectionType
-                                        Case eWalerType.BRACE, eWalerType.HSUB, eWalerType.VSUB
-                                            CL.RemoveAt(i)
-                                            Continue For
-                                    End Select
-                                Else
+                                If WL.WalerSectionType <> eWalerType.WALER Then
                                     CL.RemoveAt(i)
                                     Continue For
                                 End If
