@@ -45,8 +45,6 @@ Partial Module MOD_Struts3D
                 End Select
 
             Case 1 ' hydraulic strut
-                Dim qq As Double
-                A = P3.HydraulicStruts(Me.SP_Index).MainStrutSection.BM.A
                 A = P3.HydraulicStruts(Me.SP_Index).ReturnEquivalenArea(L, P3.HydraulicStruts(Me.SP_Index).MainStrutSection.BM.E)
                 E = P3.HydraulicStruts(Me.SP_Index).MainStrutSection.BM.E
                 Ixx = P3.HydraulicStruts(Me.SP_Index).MainStrutSection.BM.Ixx
