@@ -41,7 +41,6 @@ Partial Module MOD_Struts3D
             Dim OFFset1real As Double
             Dim OFFset2real As Double
             Dim PnNOD As Integer
-            Dim PnWP As Integer
             Dim KEEP_ANGLE As Boolean = True
 
             Select Case Me.GENERALTYPE
@@ -103,9 +102,6 @@ Partial Module MOD_Struts3D
                         NN1.X = BB.X + OFFset1real * DX
                         NN1.Y = BB.Y + OFFset1real * DY
                         NN1.Z = WLS(WL1_Index).Z
-                        ' PnWP is only set here. Type 1 reads the perimeter from its own wale inside
-                        ' the Try.
-                        PnWP = WLS(WL1_Index).WP_Index
                     End If
                     Select Case Me.GENERALTYPE
                         Case Is = 0
