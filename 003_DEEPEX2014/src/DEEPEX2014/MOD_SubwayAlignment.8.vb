@@ -563,17 +563,7 @@ continuefor:
                 End If
             Next
             Dim newStationList As New List(Of Integer)
-            Dim newpoiterlist As New List(Of AlignmentNode)
             Dim newconectionList As New List(Of List(Of Integer))
-            For i = 1 To subwayaligment.Stations.Count - 1
-                Dim listStationPoints As New List(Of Node3D)
-                For j = 0 To listStationPoints.Count - 1
-                    Dim tempnodeAl As New AlignmentNode
-                    tempnodeAl.Point.X = listStationPoints(j).X
-                    tempnodeAl.Point.Y = listStationPoints(j).Y
-                    newpoiterlist.Add(tempnodeAl)
-                Next
-            Next
             subwayaligment.Points = returnList
         End Sub
 
