@@ -258,11 +258,6 @@ Partial Module MOD_Supports
             Dim kSub As Double
             Dim myWbase As Double = (CE.GetWeight(DS.ProjectInfo, P3.Concrete, P3.Timber, P3.Steel, P3.RebarSteel)) / Me.S
             For k As Integer = 0 To Me.IsActive.GetUpperBound(0)
-                If IsActive(k) = True Then
-                    kSub = ReturnBaseSubgradeModulus(k, DS, MySoils, Slabs, P3.Borings, P3)
-                End If
-            Next
-            For k As Integer = 0 To Me.IsActive.GetUpperBound(0)
                 If Me.IsActive(k) = True And TreatSlabAsPlug(k) = True Then
                     'set values to results
 
