@@ -209,11 +209,7 @@ Module MOD_SupportElementCalculator
             If DISTabovePushOver = 0.0# Then AnalysisProfile.H.LateralAssume.AnalysisType = 1
 
 
-            Try
-                Call PAC.AnalyzeOneStage(P3, MyN, MySoils, DS, F.MyPile.MyPile.MyPile, AnalysisProfile.H, PileResults, MyBoring, LG, TrapLoads, True, False, Nothing, DR_SIDE)
-            Catch ex As Exception
-                Throw
-            End Try
+            Call PAC.AnalyzeOneStage(P3, MyN, MySoils, DS, F.MyPile.MyPile.MyPile, AnalysisProfile.H, PileResults, MyBoring, LG, TrapLoads, True, False, Nothing, DR_SIDE)
 
             Return PileResults
 
@@ -288,12 +284,8 @@ Module MOD_SupportElementCalculator
             ' LuV and the support index are written onto the pile before the analysis. Li(0) must
             ' exist, or the analysis fails and the error is passed to the caller.
             F.MyPile.MyPile.MyPile.LuV = F.LuV
-            Try
-                F.MyPile.MyPile.MyPile.Li(0).NonHelicalIndex = F.Index
-                Call PAC.AnalyzeOneStage(P3, MyN, MySoils, DS, F.MyPile.MyPile.MyPile, AnalysisProfile.H, PileResults, MyBoring, LG, TrapLoads, True, False, Nothing, DR_Side)
-            Catch ex As Exception
-                Throw
-            End Try
+            F.MyPile.MyPile.MyPile.Li(0).NonHelicalIndex = F.Index
+            Call PAC.AnalyzeOneStage(P3, MyN, MySoils, DS, F.MyPile.MyPile.MyPile, AnalysisProfile.H, PileResults, MyBoring, LG, TrapLoads, True, False, Nothing, DR_Side)
 
             Return PileResults
 
