@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports DEEPEX2014
 
 ''' <summary>
@@ -62,16 +61,14 @@ Public Class SupportElementTests
         ' Unit system 1 is English (inches): 0.6 in stays 0.6 in (0.217 in2), and the 15.24 mm
         ' strand is 0.6 in as well, not 1.524 (cm)
         SetNewUnitConversions(UnitConvert)
-        Dim T As Type = GetType(MOD_SteelCodes).Assembly.GetType("DEEPEX2014.MOD_Strands+SteelStrand")
         Dim MyI As New MODprojectInfo.ProjectInformation With {.UnitSystem = 1}
-        Dim Inch As Object = Activator.CreateInstance(T)
-        T.GetMethod("SetStrandInch").Invoke(Inch, New Object() {0.6, MyI, 0.76748})
-        Dim MM As Object = Activator.CreateInstance(T)
-        T.GetMethod("SetStrandMM", {GetType(Double).MakeByRefType(), GetType(MODprojectInfo.ProjectInformation).MakeByRefType(), GetType(Double).MakeByRefType()}).Invoke(MM, New Object() {15.24, MyI, 0.76748})
-        For Each S As Object In {Inch, MM}
-            Dim R As Object = T.GetField("R").GetValue(S)
-            Assert.Equal(0.6, CDbl(R.GetType().GetField("D").GetValue(R)), 6)
-            Assert.Equal(0.217, CDbl(R.GetType().GetField("Ast").GetValue(R)), 3)
+        Dim Inch As New MOD_Strands.SteelStrand
+        Inch.SetStrandInch(0.6, MyI, 0.76748)
+        Dim MM As New MOD_Strands.SteelStrand
+        MM.SetStrandMM(15.24, MyI, 0.76748)
+        For Each S As MOD_Strands.SteelStrand In {Inch, MM}
+            Assert.Equal(0.6, S.R.D, 6)
+            Assert.Equal(0.217, S.R.Ast, 3)
         Next
     End Sub
 
