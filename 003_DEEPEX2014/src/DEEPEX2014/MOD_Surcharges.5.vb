@@ -33,11 +33,12 @@ Partial Module MOD_Surcharges
     Public Sub Swap_Surcharge_Points(ByRef S1 As Surcharge)
         Dim i As Integer
 
+        ' x, z, Qx and Qz are read-only functions, so the stored fields are swapped.
+        Mod_Math.SwapValues(S1.X1, S1.X2)
         For i = 0 To S1.IsActive.GetUpperBound(0)
-            Mod_Math.SwapValues(S1.x(0), S1.x(1))
-            Mod_Math.SwapValues(S1.z(0, i), S1.z(1, i))
-            Mod_Math.SwapValues(S1.Qx(0, i), S1.Qx(1, i))
-            Mod_Math.SwapValues(S1.Qz(0, i), S1.Qz(1, i))
+            Mod_Math.SwapValues(S1.Q(i).Z1, S1.Q(i).Z2)
+            Mod_Math.SwapValues(S1.Q(i).qX1, S1.Q(i).qX2)
+            Mod_Math.SwapValues(S1.Q(i).qZ1, S1.Q(i).qZ2)
         Next i
 
     End Sub
@@ -488,8 +489,8 @@ Partial Module MOD_Surcharges
             If x <= xL Then
                 Zft = Zb - rt * (x - xL)
                 If Z > Zft Then Exit Function
-                ' xR + (xL - xR) reduces to xL, clipped by xLimR.
-                Zbt = xR + (xL - xR)
+                ' The far edge is mirrored about xL by the horizontal distance, clipped by xLimR.
+                Zbt = xR + (xL - x)
                 Zbt = Math.Min(Zbt, xLimR)
                 EffectiveLengthAtElevationRestricted = Zbt - x
             Else
