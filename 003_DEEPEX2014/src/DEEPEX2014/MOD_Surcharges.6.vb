@@ -70,6 +70,7 @@ Partial Module MOD_Surcharges
                 End If
             End If
         End If
+        THETAxTAN = -Math.Tan(THETAxRad)
         ' A vertical strip, a sloped strip or a non-uniform load cannot use the single projection
         ' and is integrated point by point instead.
         If Not S1.IsSurface AndAlso S1.x(0) = S1.x(1) Then GoTo L0
@@ -85,8 +86,8 @@ Partial Module MOD_Surcharges
             Zproj = S1.z(1, MyN) + THETAxTAN * (x - S1.x(1))
         End If
         ' Zproj is the same elevation that DetermineSurchargeProjections computes as Zint(0). A
-        ' projection below the lowest wall elevation adds nothing.
-        If Zproj < EL([iN]) Then Exit Sub
+        ' projection at or below the lowest wall elevation adds nothing.
+        If Zproj <= EL([iN]) Then Exit Sub
         ' The simple projection also needs the stage surface to be horizontal under the strip on
         ' both sides of the wall.
         If Not StageSurfacePointsAreHorizontal(ST.SurfaceL, S1.x(0), S1.x(1), S1.z(0, MyN)) Then GoTo L0
@@ -206,16 +207,16 @@ L0:     'IF NOT A =SURFACE>>HAS TO BE INTEGRATED ON THE WALL STAGE SURFACE==> IN
                 iStart = 0
                 For i = 0 To USN
                     If xSur(i) >= xINT1 Then
-                        iStart = i + 1
+                        iStart = i
                         Exit For
                     End If
                 Next
                 iINT2 = [iN]
                 yLast = EL([iN])
-                Q1 = S1.Qz(0, MyN) + (xINT1 - S1.x(0)) * slope
+                Q1 = S1.Qz(0, MyN) * LF + (xINT1 - S1.x(0)) * slope
                 '2] FIRST SECTRION ALONG THE X DIREZIONE ACCORDINGLY TO THE dunit tan(theta)
                 i1 = iStart
-                yINT2 = ySur(i1) + TANTHETA * (x - S1.x(i1))
+                yINT2 = ySur(i1) + TANTHETA * (x - xSur(i1))
                 Q2 = S1.Qz(0, MyN) * LF + (xSur(i1) - S1.x(0)) * slope
                 iINT1 = Find_iAtEL(EL, yINT2)
                 ' Find_iAtEL gives a negative index off the wall. A band is added only when the
@@ -280,7 +281,7 @@ L0:     'IF NOT A =SURFACE>>HAS TO BE INTEGRATED ON THE WALL STAGE SURFACE==> IN
                         Exit For
                     End If
                 Next
-                iINT2 = iStart
+                iINT2 = [iN]
                 yLast = EL([iN])
                 Q1 = S1.Qz(0, MyN) * LF + (xINT1 - S1.x(0)) * slope
                 '2] FIRST SECTRION ALONG THE X DIREZIONE ACCORDINGLY TO THE dunit tan(theta)
@@ -297,11 +298,11 @@ L0:     'IF NOT A =SURFACE>>HAS TO BE INTEGRATED ON THE WALL STAGE SURFACE==> IN
                 End If
             Else
                 'SE INTEGRIAMO SINO A QUESTA QUOTA ALLORA LA SOVRACCARICA NON ENTRA PER NULLA NEL SV
-                i1 = 1
-                yLast = ySur(i1) - TANTHETA * (x - S1.x(i1))
+                i1 = USN
+                yLast = ySur(i1) - TANTHETA * (x - xSur(i1))
                 'TROVA IL PRECEDENTE NODO DOVE SI VA AD INTEGRARE:
                 iINT2 = Find_iAtEL(EL, yLast)
-                i2 = 1 : Q1 = S1.Qz(1, MyN)
+                i2 = USN : Q1 = S1.Qz(1, MyN) * LF
                 If iINT2 < 0 Then
                     Dim MyNODE As NODE
                     MyNODE.X = x : MyNODE.Y = EL([iN]) : MyNODE.Z = EL([iN])
@@ -323,7 +324,7 @@ L0:     'IF NOT A =SURFACE>>HAS TO BE INTEGRATED ON THE WALL STAGE SURFACE==> IN
                 'APPLICAZIONE ALLA RESTANTE PORZIONE
                 For i = i2 To 1 Step -1
                     i1 = i - 1
-                    yINT2 = ySur(i1) - TANTHETA * (x - S1.x(i1))
+                    yINT2 = ySur(i1) - TANTHETA * (x - xSur(i1))
                     iINT1 = Find_iAtEL(EL, yINT2)
                     Q2 = S1.Qz(0, MyN) * LF + (xSur(i1) - S1.x(0)) * slope
                     If iINT1 >= 0 And iINT1 < iINT2 Then
@@ -374,9 +375,9 @@ L0:
         ELBott = Math.Max(ST.SurfaceL(ST.SurfaceL.GetUpperBound(0)).Y, ST.SurfaceR(0).Y)
         H = ELlimTriR - ELlimTri
         ' The band top is capped at the higher of the two surface elevations next to the wall. H
-        ' is measured before this cap.
+        ' is measured before this cap; a band the cap would invert keeps its height below the cap.
         ELlimTriR = Math.Min(ELlimTriR, ELBott)
-        If ELlimTri >= ELlimTriR Then ELlimTriR = ELlimTri - H
+        If ELlimTri >= ELlimTriR Then ELlimTri = ELlimTriR - H
         If H <= 0 Then Exit Sub
 
         Dim iFirst As Integer = Find_iAtEL(MyW, ELlimTriR)
