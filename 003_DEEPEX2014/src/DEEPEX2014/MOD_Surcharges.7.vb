@@ -263,6 +263,7 @@ Partial Module MOD_Surcharges
         ' Taken as a load left of the wall with x(1) as its near edge, unless the checks below
         ' find it lies right of the wall.
         LeftRight = -1
+        Xtrue = MyW.RES.x
 
         If S.x(0) > MyW.RES.x Then
             X1 = S.x(0)
@@ -356,7 +357,7 @@ Partial Module MOD_Surcharges
                     MyW.QpresI(I, MyN) = Math.Max(MyW.QpresI(I, MyN), SurchargeOnSpringFromKaSV(MyW.SpLI(I), MyN, sur, MyWi))
                     MyW.QpresJ(I, MyN) = Math.Max(MyW.QpresJ(I, MyN), SurchargeOnSpringFromKaSV(MyW.SpLJ(I), MyN, sur, MyWi))
                 Next
-                MyW.QpresI(iEXC, MyN) = Math.Max(MyW.QpresI(iEXC, MyN), SurchargeOnSpringFromKaSV(MyW.SpLJ(iEXC), MyN, sur, MyWi))
+                MyW.QpresI(iEXC, MyN) = Math.Max(MyW.QpresI(iEXC, MyN), SurchargeOnSpringFromKaSV(MyW.SpLI(iEXC), MyN, sur, MyWi))
             Else
                 MyW.QpresJ(iSur, MyN) = Math.Min(MyW.QpresJ(iSur, MyN), -SurchargeOnSpringFromKaSV(MyW.SpRJ(iSur), MyN, sur, MyWi))
                 For I = iSur + 1 To iEXC - 1
