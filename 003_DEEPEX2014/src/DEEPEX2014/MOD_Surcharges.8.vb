@@ -379,6 +379,11 @@ Partial Module MOD_Surcharges
             DetectPathPlan.GRP.AddPath(MyGP, False)
             DetectPathPlan.GRP.CloseFigure()
 
+            PenSur.Dispose()
+            f.Dispose()
+            c.Dispose()
+            CType(mybrush, IDisposable).Dispose()
+            MyGP.Dispose()
         End Sub
         Public Sub DrawPlan(ByRef g As Graphics, ByRef MyN As Integer, ByRef MyG As GraphSetting, ByRef MyXo As Integer, ByRef MyYo As Integer, ByRef MyI As ProjectInformation, ByRef REG As Region)
             Dim PenSur As New Pen(Color.Orange)
