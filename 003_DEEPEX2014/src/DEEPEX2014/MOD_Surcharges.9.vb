@@ -111,9 +111,10 @@ Partial Module MOD_Surcharges
                 U2.Yo = Yo
                 U2.Zo = Zo
                 U2.IsRect = IsRect
-                ' If IsActive is Nothing this throws and the catch returns with only the scalar
-                ' fields copied.
-                ns = IsActive.GetUpperBound(0)
+                ' If IsActive is Nothing, U2 gets no flags and result arrays with no cases, but
+                ' still gets the points.
+                ns = -1
+                If IsActive IsNot Nothing Then ns = IsActive.GetUpperBound(0)
                 ReDim U2.IsActive(ns)
                 ' The source's result arrays are not copied; U2 gets zeroed ones sized for ns
                 ' cases.
