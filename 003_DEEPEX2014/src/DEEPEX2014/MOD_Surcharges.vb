@@ -79,13 +79,17 @@ Partial Public Module MOD_Surcharges
         If MyUB < 0 Then
             ':UNIFORM SURCHARGES ON Ribbons
         Else
+            Dim nStart As Integer = n
             Try
                 For kand = 0 To MyUB
                     '01-06 Uniform Loads
                     U(kand).FromString(n, e, MyVER, DIVS)
                 Next kand
             Catch ex As Exception
-
+                ' The surcharges read before the failing one are kept.
+                U.RemoveRange(kand, U.Count - kand)
+                k = e.IndexOf("*** END UNIFORM AREA SURCHARGES ***", nStart)
+                If k >= 0 Then n = k
             End Try
         End If
 
@@ -198,6 +202,10 @@ Partial Public Module MOD_Surcharges
         Array_Copy(U.Y, Usury)
         'the shift to local coordinate
         TransformCoordinatesXref(Usurx, Usury, X(0), Y(0), THETArad * 180 / Math.PI)
+        ' Copies, not Array_Copy (which shares the array), so the caller's load points stay put.
+        Dim Xloc() As Double = X.Clone()
+        Dim Yloc() As Double = Y.Clone()
+        TransformCoordinatesXref(Xloc, Yloc, X(0), Y(0), THETArad * 180 / Math.PI)
         FindMaxMinOfArray(Usurx, Xmax, Xmin)
         FindMaxMinOfArray(Usury, Ymax, Ymin)
 
@@ -251,10 +259,10 @@ Partial Public Module MOD_Surcharges
                             For iL = 0 To myI2 'load points
                                 Try
                                     DQx = 0
-                                    ' Load points are taken relative to point 0, the same origin
-                                    ' the outline was shifted to.
-                                    XXX = (X(iL) - X(0)) * Math.Cos(THETArad)
-                                    YYY = (Y(iL) - Y(0)) * Math.Sin(THETArad)
+                                    ' Load points are given the same shift and turn as the
+                                    ' outline, about point 0.
+                                    XXX = Xloc(iL)
+                                    YYY = Yloc(iL)
                                     DQx = Point_Load_Boussinesq_Sx_3D(MyQac, Xi, Yi, U.Z(myN2),
                                                                       XXX, YYY, Z(iL), v(iL))
                                 Catch ex As Exception
@@ -543,6 +551,7 @@ Partial Public Module MOD_Surcharges
         iL = Math.Min(MyN, S.IsActive.GetUpperBound(0))
         'END of Initialize variables
         If S.IsActive(iL) = False Then
+            B.Dispose()
             B = New Drawing.Drawing2D.HatchBrush(Drawing.Drawing2D.HatchStyle.DottedDiamond, Drawing.Color.LightGray, Drawing.Color.Empty)
             B2.Color = Drawing.Color.Black
             MyP.Color = Drawing.Color.LightGray
@@ -573,9 +582,15 @@ Partial Public Module MOD_Surcharges
 
         ' The drawn pixel outline is stored on the surcharge each time it is drawn in plan.
         If S.DetectPathPlan Is Nothing Then S.DetectPathPlan = New DetectionPath
+        If S.DetectPathPlan.GRP IsNot Nothing Then S.DetectPathPlan.GRP.Dispose()
         S.DetectPathPlan.GRP = New Drawing.Drawing2D.GraphicsPath
         S.DetectPathPlan.GRP.AddPath(DP, False)
         S.DetectPathPlan.GRP.CloseFigure()
+        DP.Dispose()
+        B.Dispose()
+        B2.Dispose()
+        MyP.Dispose()
+        MyF.Dispose()
 
     End Sub
 
@@ -751,7 +766,7 @@ Partial Public Module MOD_Surcharges
         ' Leader height in pixels is q times SCLload. For example, q = 15 with SCLload 2 gives 30.
         TY1 = Math.Round(MySU.qZ(iL), 3) * SCLup
         yL = yi - TY1
-        For i = 0 To a.GetUpperBound(0) Step 2
+        For i = 0 To a.GetUpperBound(0) - 1 Step 2
             xi = Xo + (a(i) - D1) * Zx * ZoomX
             xL = Xo + (a(i + 1) - D1) * Zx * ZoomX
             DrawLeader(g, xi, yi, TY1, Math.PI / 2, lenL, 0, STR, MyP, MyFont)
