@@ -504,7 +504,10 @@ Partial Module MOD_3D_Project
                                 End If
                             Next j
                         Next i
-                        SetItemPerimeterIndexesFromTags()
+                        ' Surfaces3D keep their old perimeter index: the surface pass below maps it
+                        ' through iPerOriginal.
+                        SetSurfaceIndexesFromTags(Water3D)
+                        SetWallPerimeterIndexesFromTags()
                     End If
 
                 End If

@@ -398,6 +398,7 @@ Public Module MOD_Surfaces3D
             S3D2.RefAngle = S3D1.RefAngle
             ' Cloned through serialization so the copy owns its own point objects.
             If Not S3D1.TopoPoints Is Nothing Then S3D2.TopoPoints = Utilities.XML.CloneThroughSerialization(S3D1.TopoPoints)
+            If Not S3D1.SurfaceDtm Is Nothing Then S3D2.SurfaceDtm = Utilities.XML.CloneThroughSerialization(S3D1.SurfaceDtm)
             If Not S3D1.StageTopo Is Nothing Then
                 For Each [sTop] As TopoStageCollection In S3D1.StageTopo
                     S3D2.StageTopo.Add([sTop].Clone())
@@ -480,10 +481,10 @@ Public Module MOD_Surfaces3D
                 iFOUND = -1
                 For i = 0 To mI
                     Try
-                        n = iOriginal.GetUpperBound(0)
+                        n = iOriginalV.GetUpperBound(0)
                         For ii = 0 To n
-                            If iOriginal(ii) = Me.NVAR(i) Then
-                                Me.NFIX(i) = ii
+                            If iOriginalV(ii) = Me.NVAR(i) Then
+                                Me.NVAR(i) = ii
                                 GoTo 101
                             End If
                         Next
@@ -506,7 +507,7 @@ Public Module MOD_Surfaces3D
                 mI = iPerOriginal.GetUpperBound(0)
                 For i = 0 To mI
                     If m = iPerOriginal(i) Then
-                        Me.iPER = iPerOriginal(i)
+                        Me.iPER = i
                         GoTo 102
                     End If
                 Next
@@ -1040,7 +1041,18 @@ Public Module MOD_Surfaces3D
         ''' </summary>
         Public Sub ModifyUnits(ByRef u As UnitConversion)
             Z = Z * u.L
+            Zfix = Zfix * u.L
+            Zper = Zper * u.L
+            Zvar = Zvar * u.L
             Array_Multiply(Zuser, u.L)
+            If SurfaceDtm IsNot Nothing Then
+                For i As Integer = 0 To SurfaceDtm.vertexList.Count - 1
+                    SurfaceDtm.vertexList(i).x = SurfaceDtm.vertexList(i).x * u.L
+                    SurfaceDtm.vertexList(i).y = SurfaceDtm.vertexList(i).y * u.L
+                    SurfaceDtm.vertexList(i).z = SurfaceDtm.vertexList(i).z * u.L
+                Next
+                dtmCache = Nothing
+            End If
             ModifyUnitsTopoPoints(u.L)
             If StageTopo IsNot Nothing Then
                 For Each [sTop] As TopoStageCollection In StageTopo
@@ -1088,6 +1100,7 @@ Public Module MOD_Surfaces3D
                     SurfaceDtm.vertexList(i).y = SurfaceDtm.vertexList(i).y + dy
                     SurfaceDtm.vertexList(i).z = SurfaceDtm.vertexList(i).z + dz
                 Next
+                dtmCache = Nothing
             End If
         End Sub
 
@@ -1202,6 +1215,7 @@ Public Module MOD_Surfaces3D
                 End If
             Next
 
+            If n3FIN IsNot Nothing Then DISTFINAL = D
             Return n3FIN
         End Function
 
