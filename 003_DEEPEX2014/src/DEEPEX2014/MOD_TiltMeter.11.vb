@@ -60,7 +60,7 @@ Partial Module MOD_TiltMeter
             MyReport(0, i) = "Name" : MyReport(1, i) = "Name" : MyReport(2, i) = UnitDescribeString(MySite.UnitsDepth)
             MyReport(3, i) = "Reading" : MyReport(4, i) = "Axis" : MyReport(5, i) = "kPa" : MyReport(6, i) = "kPa"
             If (MySite.UnitsDepth = 1) Then
-                MyReport(4, i) = "ksf" : MyReport(5, i) = "ksf"
+                MyReport(5, i) = "ksf" : MyReport(6, i) = "ksf"
             End If
 
             For ii = 0 To (A.Count - 1)
@@ -384,7 +384,7 @@ Partial Module MOD_TiltMeter
             MyReport(0, i) = "Name" : MyReport(1, i) = "Name" : MyReport(2, i) = UnitDescribeString(MySite.UnitsDepth)
             MyReport(3, i) = "Reading" : MyReport(4, i) = "mm" : MyReport(5, i) = "%" : MyReport(6, i) = "kN"
             If (MySite.UnitsDepth = 1) Then
-                MyReport(4, i) = "in" : MyReport(5, i) = "kips" : MyReport(6, i) = "kips"
+                MyReport(4, i) = "in" : MyReport(6, i) = "kips"
             End If
 
             For ii = 0 To (A.Count - 1)
