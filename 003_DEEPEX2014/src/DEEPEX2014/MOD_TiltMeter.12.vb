@@ -84,6 +84,9 @@ Partial Module MOD_TiltMeter
             ' The label sits a fixed 25 px right and 5 px down from the centre, whatever MarkSize
             ' is.
             g.DrawString(Name, MOD_DrawDeepEX2D.MyFontLarge, objBrush, Xpix + 25, Ypix + 5)
+            objBrush.Dispose()
+            P1.Dispose()
+            MyArcPath.Dispose()
         End Sub
         Public Sub DrawTiltMeterPlanValue(ByRef g As System.Drawing.Graphics, ByRef Xo As Integer, ByRef Yo As Integer, ByRef Xref As Double, _
                                                 ByRef Yref As Double, ByRef Scale As Double, ByRef AxAngle As Double, ByVal OptBlack As Boolean, ByVal MarkSize As Integer, ByRef OptUsePixels As Boolean, _
@@ -263,6 +266,10 @@ Partial Module MOD_TiltMeter
             g.DrawLine(P1, X2, Y2, X1, Y1)
 
             g.DrawString(Name, MOD_DrawDeepEX2D.MyFontLarge, objBrush, Xpix + 25, Ypix + 5)
+            objBrush.Dispose()
+            P1.Dispose()
+            MyPath.Dispose()
+            MyMatrix.Dispose()
         End Sub
 
         Public Sub DrawCrackMeterPlanValue(ByRef g As System.Drawing.Graphics, ByRef Xo As Integer, ByRef Yo As Integer, ByRef Xref As Double, _
@@ -389,7 +396,7 @@ Partial Module MOD_TiltMeter
                 Case 3
                     MyRet = 6 'iconTriaxsensor.bmp
                 Case 12 'ratemeter
-                    MyRet = 6 'iconTriaxsensor.bmp
+                    MyRet = 7 'rect fill
                 Case 9 'generic
                     MyRet = 7 'rect fill
 
