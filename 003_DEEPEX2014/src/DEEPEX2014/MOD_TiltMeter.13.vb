@@ -62,6 +62,9 @@ Partial Module MOD_TiltMeter
             ' usual mark sizes.
             g.DrawString(Me.Name, MyFontLarge, MyBrush, PX + 25, PY + 5)
 
+            MyBrush.Dispose()
+            Pen1.Dispose()
+            INSIDEpATH.Dispose()
         End Sub
         'csk METER DRAWING IN GMP
         Public Sub DrawCrackMeterPlanGMP(ByRef g As Graphics, ByRef Xo As Integer, ByRef Yo As Integer, ByRef Xref As Double, ByRef Yref As Double, ByRef Scale As Double, ByRef AxAngle As Double, ByVal OptBlack As Boolean, ByVal MarkSize As Integer, ByRef OptUsePixels As Boolean, ByVal Xpixel1 As Integer, ByVal Ypixel1 As Integer, ByRef GMP As GMapControl)
@@ -265,7 +268,7 @@ Partial Module MOD_TiltMeter
                 ' give PX = Xo+30 and PY = Yo+20.
                 PX = Xo + (x - Xref) * Scale * Math.Cos(AxAngle) + (Yref - y) * Scale * Math.Sin(AxAngle)
 
-                PY = Yo + (x - Xref) * Scale * Math.Sin(AxAngle) + (Yref - y) * Scale * Math.Cos(AxAngle)
+                PY = Yo - (x - Xref) * Scale * Math.Sin(AxAngle) + (Yref - y) * Scale * Math.Cos(AxAngle)
             Else
                 ' In pixel mode the survey coordinates are ignored and the stored pixel position
                 ' is scaled from the origin.
