@@ -228,7 +228,7 @@ Partial Module MOD_TiltMeter
                 Dim dy As Double = (SensorVector.Y * myD)
                 Dim dz As Double = (SensorVector.Z * myD)
                 If ReportLatLong = True Then
-                    dx = MapReference.DistanceToLatitude(dx, MyI)
+                    dx = MapReference.DistanceToLatitude(dx / Cos(RAD(LAT)), MyI)
                     dy = MapReference.DistanceToLatitude(dy, MyI)
                     BASE.X += dx
                     BASE.Y += dy
@@ -295,7 +295,7 @@ Partial Module MOD_TiltMeter
             ' Lat/long is written only when both head values are nonzero; otherwise the channel
             ' keeps whatever LAT/LNG it had.
             If Me.LAT <> 0.0# And Me.LNG <> 0.0# Then
-                dx = MapReference.DistanceToLatitude(dx, MyI)
+                dx = MapReference.DistanceToLatitude(dx / Cos(RAD(LAT)), MyI)
                 dy = MapReference.DistanceToLatitude(dy, MyI)
 
                 s.LNG = LNG + dx
@@ -446,6 +446,7 @@ Partial Module MOD_TiltMeter
                 Dim Yr As Integer = y1 - (draw_dist / 2)
 
                 g.FillEllipse(mybrush, Xr, Yr, CSng(draw_dist), CSng(draw_dist))
+                mybrush.Dispose()
 
 
             End If
@@ -706,6 +707,9 @@ Partial Module MOD_TiltMeter
             ' Only the circle, not the cross bars, counts for hit testing.
             GRP.AddEllipse(x1 - xtemp, y1 - xtemp, x3, x3)
             If OptShowText = True Then DrawScaledText(g, x3, x1, y1, TextToDraw, solidbrush)
+            solidbrush.Dispose()
+            solidBrushBkGround.Dispose()
+            p.Dispose()
         End Sub
         Sub DrawPlanCircleWithFill(ByRef g As Graphics,
                                     ByRef BackColor As Color, ByRef FrontColor As Color,
@@ -736,6 +740,9 @@ Partial Module MOD_TiltMeter
             g.DrawEllipse(p, x1 - xtemp, y1 - xtemp, x3, x3)
             GRP.AddEllipse(x1 - xtemp, y1 - xtemp, x3, x3)
             If OptShowText = True Then DrawScaledText(g, x3, x1, y1, TextToDraw, solidbrush)
+            solidbrush.Dispose()
+            solidBrushBkGround.Dispose()
+            p.Dispose()
         End Sub
     End Class
 
