@@ -48,6 +48,9 @@ Partial Module MOD_TiltMeter
             If OptShowText Then
                 DrawScaledText(g, r1, x1, y1, TextToDraw, B1)
             End If
+            B1.Dispose()
+            B2.Dispose()
+            Pf.Dispose()
         End Sub
         ''' <summary>
         ''' Circle outline with a diagonal X whose arms reach just past the rim.
@@ -89,6 +92,9 @@ Partial Module MOD_TiltMeter
             If OptShowText Then
                 DrawScaledText(g, r1, x1, y1, TextToDraw, B1)
             End If
+            B1.Dispose()
+            B2.Dispose()
+            Pf.Dispose()
         End Sub
         ''' <summary>
         ''' Circle split into four alternately coloured quarters, with a diagonal X and an outline.
@@ -136,6 +142,9 @@ Partial Module MOD_TiltMeter
             If OptShowText Then
                 DrawScaledText(g, r1, x1, y1, TextToDraw, B1)
             End If
+            B1.Dispose()
+            B2.Dispose()
+            Pf.Dispose()
         End Sub
         ''' <summary>
         ''' Square outline, rotated by angDEG when it is non-zero, appended to GRP.
@@ -191,14 +200,19 @@ Partial Module MOD_TiltMeter
                 Dim theMatrix As New Drawing2D.Matrix
                 theMatrix.RotateAt(CSng(angDEG), p)
                 gp.Transform(theMatrix)
+                theMatrix.Dispose()
             End If
 
             g.DrawPath(Pf, gp)
             GRP.AddPath(gp, True)
+            gp.Dispose()
 
             If OptShowText Then
                 DrawScaledText(g, r1, x1, y1, TextToDraw, B1)
             End If
+            B1.Dispose()
+            B2.Dispose()
+            Pf.Dispose()
         End Sub
         ''' <summary>
         ''' Box filled with BackColor when OptFill is set, with a straight cross through (x1, y1).
@@ -242,6 +256,7 @@ Partial Module MOD_TiltMeter
             cpt(3).X = cpt(0).X
             cpt(3).Y = cpt(2).Y
             gp.AddLines(cpt)
+            gp.CloseFigure()
             If angDEG <> 0 Then
                 Dim p As New System.Drawing.PointF
                 p.X = x1
@@ -249,12 +264,14 @@ Partial Module MOD_TiltMeter
                 Dim theMatrix As New Drawing2D.Matrix
                 theMatrix.RotateAt(angDEG, p)
                 gp.Transform(theMatrix)
+                theMatrix.Dispose()
             End If
             If OptFill Then
                 g.FillPath(B2, gp)
             End If
             g.DrawPath(Pf, gp)
             GRP.AddPath(gp, True)
+            gp.Dispose()
             ' The cross is drawn after fill and outline, in screen axes, and does not follow
             ' angDEG.
             g.DrawLine(Pf, x1 - r2, y1, x1 + r2, y1)
@@ -263,6 +280,9 @@ Partial Module MOD_TiltMeter
             If OptShowText Then
                 DrawScaledText(g, r1, x1, y1, TextToDraw, B1)
             End If
+            B1.Dispose()
+            B2.Dispose()
+            Pf.Dispose()
         End Sub
         ''' <summary>
         ''' Square filled with BackColor when OptFill is set, with a diagonal X.
@@ -314,12 +334,14 @@ Partial Module MOD_TiltMeter
                 Dim theMatrix As New Drawing2D.Matrix
                 theMatrix.RotateAt(angDEG, p)
                 gp.Transform(theMatrix)
+                theMatrix.Dispose()
             End If
             If OptFill Then
                 g.FillPath(B2, gp)
             End If
             g.DrawPath(Pf, gp)
             GRP.AddPath(gp, True)
+            gp.Dispose()
             ' The X arms end at ±r2 on both axes, beyond the square's corners at ±w1 since r2 is
             ' at least w1 + 1, and they do not turn with angDEG.
             g.DrawLine(Pf, x1 - r2, y1 - r2, x1 + r2, y1 + r2)
@@ -327,6 +349,9 @@ Partial Module MOD_TiltMeter
             If OptShowText Then
                 DrawScaledText(g, r1, x1, y1, TextToDraw, B1)
             End If
+            B1.Dispose()
+            B2.Dispose()
+            Pf.Dispose()
         End Sub
         ''' <summary>
         ''' Box built as in DrawPlanBoxFillCross, with a diagonal X in place of the cross.
@@ -370,6 +395,7 @@ Partial Module MOD_TiltMeter
             cpt(3).X = cpt(0).X
             cpt(3).Y = cpt(2).Y
             gp.AddLines(cpt)
+            gp.CloseFigure()
             If angDEG <> 0 Then
                 Dim p As New System.Drawing.PointF
                 p.X = x1
@@ -377,17 +403,22 @@ Partial Module MOD_TiltMeter
                 Dim theMatrix As New Drawing2D.Matrix
                 theMatrix.RotateAt(angDEG, p)
                 gp.Transform(theMatrix)
+                theMatrix.Dispose()
             End If
             If OptFill Then
                 g.FillPath(B2, gp)
             End If
             g.DrawPath(Pf, gp)
             GRP.AddPath(gp, True)
+            gp.Dispose()
             g.DrawLine(Pf, x1 - r2, y1 - r2, x1 + r2, y1 + r2)
             g.DrawLine(Pf, x1 + r2, y1 - r2, x1 - r2, y1 + r2)
             If OptShowText Then
                 DrawScaledText(g, r1, x1, y1, TextToDraw, B1)
             End If
+            B1.Dispose()
+            B2.Dispose()
+            Pf.Dispose()
         End Sub
         ''' <summary>
         ''' Rectangle rotated by angDEG when it is non-zero, filled with BackColor when OptFill is
@@ -442,15 +473,20 @@ Partial Module MOD_TiltMeter
                 Dim theMatrix As New Drawing2D.Matrix
                 theMatrix.RotateAt(angDEG, p)
                 gp.Transform(theMatrix)
+                theMatrix.Dispose()
             End If
             If OptFill Then
                 g.FillPath(B2, gp)
             End If
             g.DrawPath(Pf, gp)
             GRP.AddPath(gp, True)
+            gp.Dispose()
             If OptShowText Then
                 DrawScaledText(g, r1, x1, y1, TextToDraw, B1)
             End If
+            B1.Dispose()
+            B2.Dispose()
+            Pf.Dispose()
         End Sub
         ''' <summary>
         ''' Rectangle as in DrawPlanRectFill, plus a thick line along its rotated vertical axis.
@@ -495,6 +531,7 @@ Partial Module MOD_TiltMeter
             cpt(3).X = cpt(0).X
             cpt(3).Y = cpt(2).Y
             gp.AddLines(cpt)
+            gp.CloseFigure()
             If angDEG <> 0 Then
                 Dim p As New System.Drawing.PointF
                 p.X = x1
@@ -502,12 +539,14 @@ Partial Module MOD_TiltMeter
                 Dim theMatrix As New Drawing2D.Matrix
                 theMatrix.RotateAt(angDEG, p)
                 gp.Transform(theMatrix)
+                theMatrix.Dispose()
             End If
             If OptFill Then
                 g.FillPath(B2, gp)
             End If
             g.DrawPath(Pf, gp)
             GRP.AddPath(gp, True)
+            gp.Dispose()
             msngSeg = CInt(1.5 * r1)
             Dim dbAngSeg As Double = 0
             ' The line runs along the symbol's rotated vertical axis. Its direction angle is 90°
@@ -523,6 +562,9 @@ Partial Module MOD_TiltMeter
             If OptShowText Then
                 DrawScaledText(g, r1, x1, y1, TextToDraw, B1)
             End If
+            B1.Dispose()
+            B2.Dispose()
+            Pf.Dispose()
         End Sub
         ''' <summary>
         ''' Downward triangle with two horizontal lines beneath it.
@@ -575,6 +617,7 @@ Partial Module MOD_TiltMeter
                 Dim theMatrix As New Drawing2D.Matrix
                 theMatrix.RotateAt(angDEG, p)
                 gp.Transform(theMatrix)
+                theMatrix.Dispose()
             End If
             gp.CloseFigure()
             If OptFill Then
@@ -582,6 +625,7 @@ Partial Module MOD_TiltMeter
             End If
             g.DrawPath(Pf, gp)
             GRP.AddPath(gp, True)
+            gp.Dispose()
             ' cpt holds PointF values, so the path transform left them unrotated. These two lines
             ' therefore sit below the apex in screen axes whatever angDEG is. The first spans the
             ' triangle's full width at apex level: with w1 = 8 it runs x1-16..x1+16 at y1+24.
@@ -599,6 +643,9 @@ Partial Module MOD_TiltMeter
             If OptShowText Then
                 DrawScaledText(g, r1, x1, y1, TextToDraw, B1)
             End If
+            B1.Dispose()
+            B2.Dispose()
+            Pf.Dispose()
         End Sub
         ''' <summary>
         ''' r1 arrives as the symbol diameter and is ByRef, so capping it at 14 also changes the
@@ -614,6 +661,7 @@ Partial Module MOD_TiltMeter
                 Dim myf As Drawing.Font
                 myf = New Drawing.Font("Arial", r1, Drawing.FontStyle.Regular)
                 g.DrawString(TextToDraw, myf, MyB1, x1 + 3, y1 - r1 - FontMax)
+                myf.Dispose()
             End If
         End Sub
 #Region "Critical Alert Level"
