@@ -177,8 +177,8 @@ Partial Module MOD_TiltMeter
                 Case 2 '3rd Order Steinhart
 
                     ' Steinhart-Hart in ln(R): 1 / (a1 + b1*lnR + c1*(lnR)^3), then Offset is
-                    ' subtracted. Rohms must be positive, or Math.Log gives NaN or -Infinity.
-                    Tot = 1 / (a1 + (b1 * Math.Log(Rohms)) + (c1 * Math.Pow(Math.Log(Rohms), 3))) - Me.Offset
+                    ' added. Rohms must be positive, or Math.Log gives NaN or -Infinity.
+                    Tot = 1 / (a1 + (b1 * Math.Log(Rohms)) + (c1 * Math.Pow(Math.Log(Rohms), 3))) + Me.Offset
                     Return Tot
 
                 ' Any other equation type falls through and returns 0, the default for Double.
@@ -230,7 +230,7 @@ Partial Module MOD_TiltMeter
         Public Sub SetLoadSensingCrackMeter(ByVal OptReadProcessedData As Boolean)
             Me.TYPE = 5
             ConversionFactor = 0.03072
-            ConversionFactor = 1
+            If OptReadProcessedData Then ConversionFactor = 1
             If OptReadProcessedData = False Then
                 UseConversionFactor = True
                 UNITS_RAW = "digits"
@@ -554,7 +554,7 @@ Partial Module MOD_TiltMeter
                     Case 5
                         Return "mm" 'mm
                     Case 6
-                        Return "F" 'C
+                        Return "C" 'C
                     Case 7
                         Return MyI.UnitS 'kPa units
                     Case 8
