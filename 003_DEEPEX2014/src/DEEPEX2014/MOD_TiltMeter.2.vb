@@ -179,13 +179,14 @@ Partial Module MOD_TiltMeter
                 If xb Then
                     Dim SS2() As String = ss.Split("\"c)
                     Dim Nome As String = SS2(SS2.Length - 1)
-                    ' Any exception while reading one config drops that instrument without notice,
-                    ' and the rest still load. A partly read object is never added.
+                    ' Any exception while reading one config drops that instrument and writes a trace
+                    ' warning, and the rest still load. A partly read object is never added.
                     Try
                         Dim GINO As New SensorCollection(False)
                         GINO.ReadConfigFile(ss + "\conf.xml")
                         s.Add(GINO)
                     Catch ex As Exception
+                        System.Diagnostics.Trace.TraceWarning("Instrument " & Nome & " not loaded from " & ss & "\conf.xml: " & ex.Message)
 
                     End Try
 
