@@ -16,8 +16,14 @@ Partial Module MOD_TiltMeter
             FileOpen(FF, MyFile, OpenMode.Input)
             ' The first line of the summary file is skipped, and the second is taken as the column
             ' header row.
-            LineInput(FF)
-            Dim a As String = LineInput(FF)
+            Dim a As String
+            Try
+                LineInput(FF)
+                a = LineInput(FF)
+            Catch
+                FileClose(FF)
+                Throw
+            End Try
             Dim HEADER_SPLIT As String() = a.Split(",")
             RemoveQuoteCharFromArray(HEADER_SPLIT)
 
@@ -165,6 +171,7 @@ Partial Module MOD_TiltMeter
             Dim MySensor As New SensorCollection(True)
             Dim HEADER_SPLIT As String()
             Dim GOT_COMPLETE_READING As Boolean = True
+            Try
             ' These nine metadata lines are read in fixed order, one per line, taking field 1.
             ' Reordering the calls shifts every field that follows.
             MySensor.ImportLine(FF, 1, MySensor.NodeID, GOT_COMPLETE_READING)
@@ -183,6 +190,10 @@ Partial Module MOD_TiltMeter
 
 
             a = LineInput(FF)
+            Catch
+                FileClose(FF)
+                Throw
+            End Try
 
             HEADER_SPLIT = a.Split(",")
             RemoveQuoteCharFromArray(HEADER_SPLIT)
@@ -198,9 +209,8 @@ Partial Module MOD_TiltMeter
             ' Only the first data row is read, and only to decide which channels to create. A
             ' matched column whose value is empty in this row gets no channel. Readings themselves
             ' are imported elsewhere.
-            a = LineInput(FF)
-
             Try
+                a = LineInput(FF)
 
                 Dim C0 As String() = a.Split(",")
 
@@ -231,7 +241,7 @@ Partial Module MOD_TiltMeter
                         ' Only the first column matching "AtmPressure" becomes a channel.
                         IDX = AtmPressure(0)
                         ' If the first data row has fewer fields than the header, this indexing
-                        ' throws. The catch below then keeps whatever channels were already added.
+                        ' throws. The catch below then returns Nothing.
                         If C0(IDX) <> "" Then
                             Dim Ch As New SensorChannel
                             Ch.HEADER_COLUMN_READ = HEADER_SPLIT(IDX)
@@ -297,9 +307,10 @@ Partial Module MOD_TiltMeter
                                 Ch.ChannelNumber = IDX + 1
                                 Ch.Name = "Ch." & Ch.ChannelNumber & "-TEMP"
                                 Ch.HasParentChannel = True
-                                ' The parent name is built from the thermistor's own column
-                                ' number.
+                                ' The parent name is the channel of the frequency column at the
+                                ' same position among matched columns, else the thermistor's own.
                                 Ch.ParentChannelName = "Ch." & Ch.ChannelNumber
+                                If I < FreqSqIn.Count Then Ch.ParentChannelName = "Ch." & (FreqSqIn(I) + 1)
                                 Ch.TYPE = SensorChannel.TYPES.CRACK_METER_THERM
 
 
@@ -318,11 +329,12 @@ Partial Module MOD_TiltMeter
                     End If
                 End If
             Catch ex As Exception
+                MySensor = Nothing
             End Try
 
 
             FileClose(FF)
-            ' The sensor is returned even when the channel step failed. Only errors in opening the
+            ' Nothing is returned when the channel step failed. Only errors in opening the
             ' file or reading the metadata and header escape to the caller.
             Return MySensor
 
@@ -344,6 +356,7 @@ Partial Module MOD_TiltMeter
             Dim MySensor As New SensorCollection(False)
             Dim HEADER_SPLIT As String()
             Dim GOT_COMPLETE_READING As Boolean = True
+            Try
             MySensor.ImportLine(FF, 1, MySensor.NodeID, GOT_COMPLETE_READING)
             MySensor.ImportLine(FF, 1, MySensor.GatewayID, GOT_COMPLETE_READING)
             MySensor.ImportLine(FF, 1, MySensor.Model, GOT_COMPLETE_READING)
@@ -359,6 +372,10 @@ Partial Module MOD_TiltMeter
 
 
             a = LineInput(FF)
+            Catch
+                FileClose(FF)
+                Throw
+            End Try
 
             HEADER_SPLIT = a.Split(",")
             RemoveQuoteCharFromArray(HEADER_SPLIT)
@@ -371,9 +388,8 @@ Partial Module MOD_TiltMeter
 
             Dim NEXT_MARKER As Integer
 
-            a = LineInput(FF)
-
             Try
+                a = LineInput(FF)
                 Dim C0 As String() = a.Split(",")
 
                 If C0 Is Nothing Then
@@ -522,11 +538,12 @@ Partial Module MOD_TiltMeter
                     Next
                 End If
             Catch ex As Exception
+                Coll = Nothing
             End Try
 
 
             FileClose(FF)
-            ' The list is empty when no measuring channel was found or the channel step failed.
+            ' The list is empty when no measuring channel was found, and Nothing when the channel step failed.
             Return Coll
 
         End Function
@@ -640,11 +657,14 @@ Partial Module MOD_TiltMeter
                                     ' Only stored readings with fewer points than there are
                                     ' channels are extended.
                                     If Not Readings(FOUND_DATE_AT_IDX).READ.Count = Sensors.Count Then
-                                        For I As Integer = Readings(FOUND_DATE_AT_IDX).READ.Count To Sensors.Count - 1
+                                        Dim OLD_COUNT As Integer = Readings(FOUND_DATE_AT_IDX).READ.Count
+                                        For I As Integer = OLD_COUNT To Sensors.Count - 1
                                             'add new data point
-                                            'and add record values if present
                                             Readings(FOUND_DATE_AT_IDX).READ.Add(New SensorDataPoint)
-                                            If DATA_SPLIT(ID_READ_INDEX(I)) <> "" Then
+                                        Next
+                                        For I As Integer = 0 To ID_READ_INDEX.Count - 1
+                                            'and add record values if present
+                                            If ID_SENSOR_INDEX(I) >= OLD_COUNT AndAlso DATA_SPLIT(ID_READ_INDEX(I)) <> "" Then
                                                 Readings(FOUND_DATE_AT_IDX).READ(ID_SENSOR_INDEX(I)).RAW = DATA_SPLIT(ID_READ_INDEX(I))
                                             End If
                                         Next
