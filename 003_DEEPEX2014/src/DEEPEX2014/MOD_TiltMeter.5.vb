@@ -319,8 +319,8 @@ Partial Module MOD_TiltMeter
                         RF.val(i) = Math.Min(RF.val(i), Me.Readings(i).READ(Si).VALUE)
                     Next
                 End If
-                Me.ProcessedData.Add(RF)
             Next
+            Me.ProcessedData.Add(RF)
 
         End Sub
 
