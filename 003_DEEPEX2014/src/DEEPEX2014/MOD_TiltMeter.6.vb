@@ -277,8 +277,8 @@ Partial Module MOD_TiltMeter
         End Function
         ''' <summary>
         ''' Converts tiltmeter X/Y/Z channels to angles and computes deltas from the first reading.
-        ''' It adds two results, XY tilt magnitude and tilt direction. It needs both an X and a Y
-        ''' deflection channel.
+        ''' It adds two results, XY tilt magnitude and tilt direction. It needs an X and a Y
+        ''' deflection channel and the VWtilt channel that gives each reading's mode.
         ''' </summary>
         Public Sub ProcessReadingsTiltMeterYieldPoint()
             'process data per reading and channel
@@ -316,8 +316,8 @@ Partial Module MOD_TiltMeter
 
                 End Select
             Next
-            ' Z is not checked here, yet the offset block below reads Sensors(IndexZ_Deflection).
-            If IndexX_Deflection < 0 Or IndexY_Deflection < 0 Then Exit Sub
+            ' Z is not checked here; the blocks below skip Z when it is absent.
+            If IndexX_Deflection < 0 Or IndexY_Deflection < 0 Or IndexAngleDeg < 0 Then Exit Sub
             Dim TMP_TYPE As Integer
             Dim TMP_Z_ANGLE As Double
             Dim TMP_X_ANGLE As Double
@@ -325,6 +325,7 @@ Partial Module MOD_TiltMeter
             Dim _offset As Integer
 
             Dim localRawAngle As Double
+            Dim channelsReordered As Boolean = False
             'get offset
 
             _offset = 0
@@ -357,9 +358,9 @@ Partial Module MOD_TiltMeter
                             Readings(I).READ(IndexZ_Deflection).VALUE = DEG(Math.Asin(TMP_Z_ANGLE))
                         End If
                     Case 1
-                        ' Runs at most once, because it sets IndexX_Deflection to 1. After that,
+                        ' Runs at most once, because it sets channelsReordered. After that,
                         ' later readings in mode 1 skip the reordering.
-                        If IndexX_Deflection <> 1 Then
+                        If IndexX_Deflection <> 1 AndAlso Not channelsReordered Then
                             Dim ChannelA As SensorChannel = New SensorChannel()
                             ' Cloning Sensors(3) to the front shifts the old Sensors(3) to index
                             ' 4. Removing index 4 therefore moves that channel from 3 to 0. This
@@ -372,10 +373,20 @@ Partial Module MOD_TiltMeter
                             ' move.
                             For K As Integer = 0 To Me.Sensors.Count - 1
                                 Me.Sensors(K).ChannelNumber = K
+                                Select Case Me.Sensors(K).TYPE
+                                    Case Tilt_Meter_Type.thermometer_C
+                                        IndexTEMPERATURE = K
+                                    Case Tilt_Meter_Type.deflection_X_mV
+                                        IndexX_Deflection = K
+                                    Case Tilt_Meter_Type.deflection_Y_mV
+                                        IndexY_Deflection = K
+                                    Case Tilt_Meter_Type.deflection_Z_mV
+                                        IndexZ_Deflection = K
+                                    Case Tilt_Meter_Type.VWtilt
+                                        IndexAngleDeg = K
+                                End Select
                             Next
-                            IndexX_Deflection = 1
-                            IndexY_Deflection = 2
-                            IndexZ_Deflection = 3
+                            channelsReordered = True
                             ' Every reading's columns get the same move, so READ(k) stays aligned
                             ' with Sensors(k).
                             For J As Integer = 0 To Me.Readings.Count - 1
@@ -420,7 +431,9 @@ Partial Module MOD_TiltMeter
                 OffsetYVal = Me.Readings(_offset).READ(IndexY_Deflection).VALUE
             End If
             'Z type
-            If Me.Sensors(IndexZ_Deflection).UseCustomInitialValue Then
+            If IndexZ_Deflection < 0 Then
+                OffsetZVal = 0
+            ElseIf Me.Sensors(IndexZ_Deflection).UseCustomInitialValue Then
                 OffsetZVal = Me.Sensors(IndexZ_Deflection).CustomInitialValue
             Else
                 OffsetZVal = Me.Readings(_offset).READ(IndexZ_Deflection).VALUE
@@ -470,7 +483,7 @@ Partial Module MOD_TiltMeter
                     'original vector
                     Dim x0 = Math.Cos(RAD(Me.Readings(_offset).READ(IndexX_Deflection).VALUE))
                     Dim y0 = Math.Cos(RAD(Me.Readings(_offset).READ(IndexY_Deflection).VALUE))
-                    Dim z0 = Math.Cos(RAD(Me.Readings(_offset).READ(IndexZ_Deflection).VALUE))
+                    Dim z0 As Double = If(IndexZ_Deflection >= 0, Math.Cos(RAD(Me.Readings(_offset).READ(IndexZ_Deflection).VALUE)), 0.0)
 
                     'calculate dot product
 
@@ -479,7 +492,7 @@ Partial Module MOD_TiltMeter
                     For I = _offset + 1 To Me.Readings.Count - 1
                         xNew = Math.Cos(RAD(Me.Readings(I).READ(IndexX_Deflection).VALUE))
                         yNew = Math.Cos(RAD(Me.Readings(I).READ(IndexY_Deflection).VALUE))
-                        zNew = Math.Cos(RAD(Me.Readings(I).READ(IndexZ_Deflection).VALUE))
+                        If IndexZ_Deflection >= 0 Then zNew = Math.Cos(RAD(Me.Readings(I).READ(IndexZ_Deflection).VALUE))
 
                         ' Cosine of the angle between the baseline and current vectors, from the
                         ' dot product over the product of the lengths. Identical vectors give 1,
@@ -522,7 +535,7 @@ Partial Module MOD_TiltMeter
 
             Dim FirstIndex As Integer
             'process  values
-            If ListOfIndexCustom.Count = 0 Then Exit Sub
+            If ListOfIndexCustom.Count = 0 And ListOfIndexZero.Count = 0 And ListOfIndexConstant.Count = 0 Then Exit Sub
             Dim CurrentIndex As Integer
             Dim LocalInitValue As Double
             For ListPosition As Integer = 0 To ListOfIndexConstant.Count - 1
