@@ -334,7 +334,6 @@ Partial Class SensorCollection
                 indexes = ReturnIndexListBasedOnGeneralType(L, 13)
                 If indexes Is Nothing = False Then
                     If indexes.Count > 0 Then 'must have this (it was crashing in summary)
-                        RR = RR + 1
                         UpdateSummaryReportRowsFromSensorListAndMatchingChannelValues(S, RR, indexes, L, MyDate, 4, 14, OptExpandedTableData)
                     End If
                 End If
