@@ -219,6 +219,7 @@ Partial Module MOD_TiltMeter
                             iCount += nShape
                         End If
                     End If
+                    Exit For
                 Next
             End If
             GetNumberOfMatchingRowsForReport = iCount
@@ -436,7 +437,7 @@ Partial Module MOD_TiltMeter
                         Case 2
                     End Select
                 Else
-                    s(7, i) = " "
+                    s(5, i) = " "
                     s(8, i) = " "
                     s(9, i) = " "
                     s(10, i) = " "
@@ -451,7 +452,7 @@ Partial Module MOD_TiltMeter
                     End Select
                 End If
             Else
-                s(7, i) = " "
+                s(5, i) = " "
                 s(8, i) = " "
                 s(9, i) = " "
                 s(10, i) = " "
