@@ -188,7 +188,7 @@ Partial Public Module MOD_TiltMeter
                 My.Computer.FileSystem.DeleteFile(LocalFile)
             End If
 
-            Dim WC1 As New WebClient
+            Using WC1 As New WebClient
 
             'PASS AUTHENTICATION IF REQUIRED
             If Me.LoginRequired Then
@@ -196,6 +196,7 @@ Partial Public Module MOD_TiltMeter
             End If
 
             WC1.DownloadFile(myURL, LocalFile)
+            End Using
         End Sub
 
     End Class
