@@ -212,9 +212,9 @@ Public Module MOD_TimberDesign
 
         ''' <summary>
         ''' Moment strength governed by lateral buckling. When d &lt;= b the stability factor is 1
-        ''' and no buckling reduction applies. The result is FT * S * CL, where FT = Kbe E / RT^2.
-        ''' Example: Le * ConvLD = 120, d = 12, b = 4 give RT = sqrt(360), about 18.97. With Kbe =
-        ''' 0.76 and E = 1600, FT = 1216 / 360, about 3.378.
+        ''' and no buckling reduction applies. The result is fb * S * CL, with CL from FT = Kbe E / RT^2.
+        ''' Example: Le * ConvLD = 120, d = 12, b = 4 give RT = sqrt(90), about 9.487. With Kbe =
+        ''' 0.76 and E = 1600, FT = 1216 / 90, about 13.51.
         ''' </summary>
         Public Function AASHTO_MnB_Rect(ByRef MyXML As MyXML_Result, ByRef subscript As String, ByRef Selastic As Double, ByRef fb As Double, ByRef d As Double, ByRef b As Double, ByRef LeFeetOrM As Double, ByRef E As Double, ByRef MyI As ProjectInformation, Optional ByRef Kbe As Double = 0.76) As Double
             'AASHTO_LRFD 8.6
@@ -223,8 +223,8 @@ Public Module MOD_TimberDesign
             MyXML.Add_SimpleEqual("d", , Math.Round(d, MyI.RoundDX), MyI.UnitD & " for this equation check only:")
             MyXML.Add_SimpleEqual("b", , Math.Round(b, MyI.RoundDX), MyI.UnitD & " for this equation check only:")
             'AASHTO_LRFD 8.6.2-5
-            RT = Math.Min(Math.Sqrt(LeFeetOrM * MyI.ConvLD * d / b), 50)
-            MyXML.Add_SimpleEqual("r", "b", "min([Le d/b]^0.5,50) = " & Math.Round(RT, 3), " Eq. 8.6.2-5")
+            RT = Math.Min(Math.Sqrt(LeFeetOrM * MyI.ConvLD * d / (b ^ 2)), 50)
+            MyXML.Add_SimpleEqual("r", "b", "min([Le d/b^2]^0.5,50) = " & Math.Round(RT, 3), " Eq. 8.6.2-5")
             'AASHTO_LRFD 8.6.2-4
             FT = Kbe * E / (RT ^ 2)
             MyXML.Add_FractionTwoByOne("F", "be", "K", "be", , "E", , , "r", "b", "2", Math.Round(FT, MyI.RoundF + 1), MyI.UnitFy & " Eq. 8.6.2-4")
@@ -242,8 +242,8 @@ Public Module MOD_TimberDesign
                 MyXML.Add_SimpleEqual("C", "L", "(1 + A)/1.9 - [(1+A)^2/3.61 - A/0.95]^0.5 = " & Math.Round(Cp, 3), " Eq. 8.6.2-2")
             End If
             'AASHTO_LRFD 8.6.2-1
-            M = FT * Selastic * Cp * MyI.ConvFY / MyI.ConvLD
-            MyXML.Add_ThreeParameterMultiply("M", "nb." & subscript, "F", "be", "S", "el." & subscript, "C", "L", Math.Round(M, MyI.RoundM), MyI.UnitM & " Eq. 8.6.2-1")
+            M = fb * Selastic * Cp * MyI.ConvFY / MyI.ConvLD
+            MyXML.Add_ThreeParameterMultiply("M", "nb." & subscript, "f", "b", "S", "el." & subscript, "C", "L", Math.Round(M, MyI.RoundM), MyI.UnitM & " Eq. 8.6.2-1")
             Return M
         End Function
 
@@ -637,8 +637,8 @@ Public Module MOD_TimberDesign
                 End If
 
                 If CheckString > 1.0 Then
-                    BC.MaX = Mnx
-                    BC.MaY = Mny
+                    McapX = Mnx
+                    McapY = Mny
                     MyXML.Add_SimpleText("Stress check exceeds one, set moment resistances to Mrx, Mry so that stress checks can be expressed")
                     MyXML.Add_SimpleEqual("M", "rx", Math.Round(Mnx, MyI.RoundM), MyI.UnitM)
                     MyXML.Add_SimpleEqual("M", "ry", Math.Round(Mny, MyI.RoundM), MyI.UnitM)
@@ -769,7 +769,7 @@ Public Module MOD_TimberDesign
             MyXML.Add_SimpleText("Equation 8.10.1-2 adapted for biaxial bending")
             ' The relief term Pu d / 6 is split between the axes by the moment direction:
             ' cos(Theta) for x and sin(Theta) for y.
-            Dim STR_CHECK2 As Double = (Math.Abs(MuX) / MrrX) + (Math.Abs(MuY) / MrrY) - (((Pu * MyI.ConvDX) * ((d * Math.Abs(Math.Cos(Theta))) / (6.0 * MrrX) + (b * Math.Abs(Math.Sin(Theta))) / (6.0 * MrrY))))
+            Dim STR_CHECK2 As Double = (Math.Abs(MuX) / MrrX) + (Math.Abs(MuY) / MrrY) - (((Math.Abs(Pu) * MyI.ConvDX) * ((d * Math.Abs(Math.Cos(Theta))) / (6.0 * MrrX) + (b * Math.Abs(Math.Sin(Theta))) / (6.0 * MrrY))))
             MyXML.Add_SimpleEqual("rat", "2", "|Mux|/Mrrx + |Muy|/Mrry - Pu (d |Cos(" & GREEK_THETA & ")|)/(6 Mrrx) + b (|Sin(" & GREEK_THETA & ")|)/(6 Mrry))=" & Math.Round(STR_CHECK2, 3), " adapted from 8.10.1-2")
             Dim MCap03 As Double = (MrrX) * (1 - (Math.Abs(MuY) / MrrY) - ((Pu * MyI.ConvDX) * ((d * Math.Abs(Math.Cos(Theta))) / (6.0 * MrrX) + (b * Math.Abs(Math.Sin(Theta))) / (6.0 * MrrY))))
             Dim MCap04 As Double = (MrrY) * (1 - (Math.Abs(MuX) / MrrX) - ((Pu * MyI.ConvDX) * ((d * Math.Abs(Math.Cos(Theta))) / (6.0 * MrrX) + (b * Math.Abs(Math.Sin(Theta))) / (6.0 * MrrY))))
@@ -1113,6 +1113,9 @@ Public Module MOD_TimberDesign
                 'SCALE FOR PILE WEIGHT
                 L1.MxDL *= (T1(J).GetWeight(Timber, MyI) / BaseWEIGHT)
                 L1.MyDL *= (T1(J).GetWeight(Timber, MyI) / BaseWEIGHT)
+                BC1(J) = New Beam_Check
+                BC1(J).Lx = BC.Lx
+                BC1(J).Ly = BC.Ly
                 AnalyzePost(T1(J), L1, BC1(J), MyI, Timber(T1(J).TimbMatIndex), TC, IsCompMember, IsTempMember, MyXML)
             Next
 
