@@ -199,10 +199,10 @@ Public Module MOD_ToeBaseWedge
                 Me.SUR.PT = New ModMain.Dpoint(1) {}
                 Me.SUR.PT(0) = SURbaseground.PT(0) 'base wedge line
                 Me.SUR.PT(1) = SURbaseground.PT(1)
-                ' The critical surface is stored on stage MyN of the first staging entry, not in
+                ' The critical surface is stored on stage MyN of staging entry Windex, not in
                 ' Me.SLDcrit.
-                SLbasewedge.Copy(SLbasewedge, DS.Staging(0).S(MyN).TipWedgeFS.SLDcrit)
-                SLbasewedge.CopySlices(SLbasewedge, DS.Staging(0).S(MyN).TipWedgeFS.SLDcrit)
+                SLbasewedge.Copy(SLbasewedge, DS.Staging(Windex).S(MyN).TipWedgeFS.SLDcrit)
+                SLbasewedge.CopySlices(SLbasewedge, DS.Staging(Windex).S(MyN).TipWedgeFS.SLDcrit)
 
             End If
             ' A factor is returned only if some trial reported one; otherwise -1.
@@ -236,6 +236,7 @@ Public Module MOD_ToeBaseWedge
             Dim myPEN As Pen = New Pen(Drawing.Brushes.Red, 1.0)
             myPEN.DashStyle = Drawing2D.DashStyle.Dash
             Me.SUR.Draw(g, Xo, Yo, MyG, myPEN)
+            myPEN.Dispose()
         End Sub
 
     End Class
