@@ -74,12 +74,11 @@ Public Module MOD_TopoPointConnector
             w.WriteStartElement(GENNAME)
             w.WriteAttributeString("ID", ID)
 
-            ' Values become text through the current culture, so Direction 1.5 may be written as
-            ' "1,5". ReadXML converts back the same way, so files moved between cultures may not
-            ' read back.
+            ' Values other than Direction become text through the current culture. Direction is
+            ' written with the invariant culture so it reads back the same under any culture.
             w.WriteElementString("BackColor", Me.BackColor)
             w.WriteElementString("DirectionType", Me.DirectionType)
-            w.WriteElementString("Direction", Me.Direction)
+            w.WriteElementString("Direction", Me.Direction.ToString("R", System.Globalization.CultureInfo.InvariantCulture))
             w.WriteElementString("OptionStoreData", Me.OptionStoreData)
             w.WriteElementString("StoreGraphs", Me.StoreGraphs)
             Me.TopoContain.WriteToXML(w, "TopoContain")
@@ -110,7 +109,9 @@ Public Module MOD_TopoPointConnector
                     Case "DirectionType"
                         o.DirectionType = w.InnerText
                     Case "Direction"
-                        o.Direction = w.InnerText
+                        If Not Double.TryParse(w.InnerText, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, o.Direction) Then
+                            o.Direction = w.InnerText
+                        End If
                     Case "OptionStoreData"
                         o.OptionStoreData = w.InnerText
                     Case "StoreGraphs"
