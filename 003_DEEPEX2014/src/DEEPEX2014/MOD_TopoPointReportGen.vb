@@ -22,7 +22,7 @@ Module MOD_TopoPointReportGen
                 If m.MyColor = 0 Then
                     Dim stp As Integer = Rnd(131)
                     m.MyColor = MOD_InclinoViewer.generateCurveColor().ToArgb
-                    m.MySymbol = Math.Max(Rnd(9), 1)
+                    m.MySymbol = CInt(Int(Rnd() * 9)) + 1
                 End If
             Next
         End Sub
@@ -34,7 +34,7 @@ Module MOD_TopoPointReportGen
             For Each m As DeepEx2.Monitoring.TopoMeasurementSet In grp.Measurements
                 Dim stp As Integer = Rnd(131)
                 m.MyColor = MOD_InclinoViewer.generateCurveColor().ToArgb
-                m.MySymbol = Math.Max(Rnd(9), 1)
+                m.MySymbol = CInt(Int(Rnd() * 9)) + 1
             Next
         End Sub
         Public Overloads Shared Sub SetTopoColorsDark(ByRef grpl As List(Of DeepEx2.Monitoring.TopoMonitoring))
@@ -283,10 +283,13 @@ Module MOD_TopoPointReportGen
                             Dim nwWS As New Size
                             nwWS.Width = templ.ImageWidth
                             nwWS.Height = pic3.Height * templ.ImageWidth / pic3.Width
-                            pic3 = New Bitmap(pic3, nwWS)
+                            Dim pic4 As System.Drawing.Image = New Bitmap(pic3, nwWS)
+                            pic3.Dispose()
+                            pic3 = pic4
                         End If
                         g.DrawImage(pic3, 0, y0)
                         y0 += 5 + pic3.Height
+                        pic3.Dispose()
                     End If
                 Next
             End If
@@ -301,10 +304,13 @@ Module MOD_TopoPointReportGen
                             Dim nwWS As New Size
                             nwWS.Width = templ.ImageWidth
                             nwWS.Height = pic3.Height * templ.ImageWidth / pic3.Width
-                            pic3 = New Bitmap(pic3, nwWS)
+                            Dim pic4 As System.Drawing.Image = New Bitmap(pic3, nwWS)
+                            pic3.Dispose()
+                            pic3 = pic4
                         End If
                         g.DrawImage(pic3, 0, y0)
                         y0 += 5 + pic3.Height
+                        pic3.Dispose()
                     End If
                 Next
             End If
@@ -341,7 +347,7 @@ Module MOD_TopoPointReportGen
 
                     imgG.GraphControl.GraphPane.YAxis.Title.Text = "Displacement"
                     imgG.GraphControl.GraphPane.YAxis.Title.FontSpec.Size = 25
-                    imgG.GraphControl.Font = New System.Drawing.Font(MOD_DrawDeepEX2D.MyFontLarge, 25)
+                    imgG.GraphControl.Font = New System.Drawing.Font(MOD_DrawDeepEX2D.MyFontLarge.FontFamily, 25, MOD_DrawDeepEX2D.MyFontLarge.Style)
 
                     imgG.GraphControl.GraphPane.Legend.IsVisible = False
                     imgG.GraphControl.GraphPane.XAxis.Title.IsVisible = False
@@ -491,6 +497,9 @@ Module MOD_TopoPointReportGen
                     ' other.
                     g.DrawImage(imgGR, templ.ImageWidth, pos)
                     pos += hG
+                    imgGR.Dispose()
+                    imgG.Dispose()
+                    bitm.Dispose()
 
 
                 Next i
@@ -667,13 +676,14 @@ Module MOD_TopoPointReportGen
                     If Not DatesSet Then
                         MyDate1 = m1.TimeEvents(0).TimeStamp
                         MyDate2 = DeepEx2.TimeEvents.TimeLine.GetLastEvent(m1.TimeEvents).TimeStamp
+                        DatesSet = True
                     Else
-                        Dim nTime As Integer = CInt(MyDate1.ToOADate)
-                        Dim nTime2 As Integer = CInt(m1.TimeEvents(0).TimeStamp.ToOADate)
-                        MyDate1 = Date.FromOADate(Math.Max(nTime, nTime2))
+                        Dim nTime As Double = MyDate1.ToOADate
+                        Dim nTime2 As Double = m1.TimeEvents(0).TimeStamp.ToOADate
+                        MyDate1 = Date.FromOADate(Math.Min(nTime, nTime2))
 
-                        nTime = CInt(MyDate2.ToOADate)
-                        nTime2 = CInt(DeepEx2.TimeEvents.TimeLine.GetLastEvent(m1.TimeEvents).TimeStamp.ToOADate)
+                        nTime = MyDate2.ToOADate
+                        nTime2 = DeepEx2.TimeEvents.TimeLine.GetLastEvent(m1.TimeEvents).TimeStamp.ToOADate
                         MyDate2 = Date.FromOADate(Math.Max(nTime, nTime2))
 
                     End If
@@ -718,7 +728,7 @@ Module MOD_TopoPointReportGen
                         Dim TPC1 As MOD_AlertHistory.TopoPointConnector = TPC.TopoContain.GetTopoConnectorFromMatch(grC.ItemTagsOrIndexes(0))
                         If TPC1 IsNot Nothing Then
                             Dim TMS As DeepEx2.Monitoring.TopoMonitoring = MyS.ReturnTopoMonitoringGroupFromTag(TPC1.Tag_Monitoring)
-                            If TMS Is Nothing Then Exit For
+                            If TMS Is Nothing Then Continue For
                             Dim TMSet As DeepEx2.Monitoring.TopoMeasurementSet = MyS.ReturnTopoMeasurementFromTag(TPC1.Tag_MeasurementSet, TMS.Measurements)
                             GenerateGraphContainerCurvesForTopoMeasurement(grC, TMSet, myDate, MyResultTypes, FCT, dirAngleI, MyS)
                         End If
@@ -1001,6 +1011,9 @@ Module MOD_TopoPointReportGen
             g.Clear(Color.White)
             g.DrawImage(img, 0, 0)
             g.DrawRectangle(Pens.Violet, 0, 0, wH, hH)
+            g.Dispose()
+            img.Dispose()
+            CC.Dispose()
 
             Return nBK
 
@@ -1059,6 +1072,9 @@ Module MOD_TopoPointReportGen
             g.Clear(Color.White)
             g.DrawImage(img, 0, 0)
             g.DrawRectangle(Pens.Violet, 0, 0, wH, hH)
+            g.Dispose()
+            img.Dispose()
+            CC.Dispose()
 
             Return nBK
 
@@ -1103,6 +1119,7 @@ Module MOD_TopoPointReportGen
                             r.Width = nB.Width
                             r.Height = nB.Height
                             gct.MyDetectPath.GRP.AddRectangle(r)
+                            nB.Dispose()
                         End If
                     Catch ex As Exception
 
@@ -1144,6 +1161,7 @@ Module MOD_TopoPointReportGen
                             r.Width = nB.Width
                             r.Height = nB.Height
                             gct.MyDetectPath.GRP.AddRectangle(r)
+                            nB.Dispose()
                         End If
                     Catch ex As Exception
 
@@ -1315,6 +1333,7 @@ Module MOD_TopoPointReportGen
                             TBL(2, i) = " "
                             TBL(3, i) = " "
                             TBL(4, i) = " "
+                            TBL(5, i) = " "
                             TBL(6, i) = " "
                             TBL(7, i) = " "
                         End If
