@@ -42,11 +42,12 @@ Public Module MOD_TopoPointReportTemplate
         Public Shared Sub WriteConfigFile(ByRef WorkDIR As String, ByRef ID1 As String, ByRef L As List(Of TopoPointReportTemplate))
             ' The _TOPOTEMPLATES folder must already exist. Any existing file is overwritten.
             Dim SPathCONFIG As String = WorkDIR & "\_TOPOTEMPLATES\topotemplates.xml"
-            Dim w = New Xml.XmlTextWriter(SPathCONFIG, System.Text.Encoding.UTF8)
+            Using w = New Xml.XmlTextWriter(SPathCONFIG, System.Text.Encoding.UTF8)
             w.WriteStartDocument()
             WriteXMLlist(w, L, "TopoPointReportList")
             w.WriteEndDocument()
             w.Close()
+            End Using
         End Sub
         Public Shared Sub ReadDataFile(ByRef BaseDIR As String, ByRef L As List(Of TopoPointReportTemplate))
             ' BaseDIR is used as the full path of the XML file, not as a folder.
@@ -234,11 +235,12 @@ Public Module MOD_TopoPointReportTemplate
         Public ShowAlerts As Boolean = True
         Public Shared Sub WriteFile(ByRef WorkDIR As String, ByRef ID1 As String, ByRef L As List(Of TopoPointReportInstance))
             Dim SPathCONFIG As String = WorkDIR & "\_TOPOTEMPLATES\toporeportinstances.xml"
-            Dim w = New Xml.XmlTextWriter(SPathCONFIG, System.Text.Encoding.UTF8)
+            Using w = New Xml.XmlTextWriter(SPathCONFIG, System.Text.Encoding.UTF8)
             w.WriteStartDocument()
             WriteListXML(w, L, "TopoPointReportInstanceList")
             w.WriteEndDocument()
             w.Close()
+            End Using
         End Sub
         Public Shared Sub ReadFile(ByRef BaseDIR As String, ByRef L As List(Of TopoPointReportInstance))
             Dim SPathCONFIG As String = BaseDIR
