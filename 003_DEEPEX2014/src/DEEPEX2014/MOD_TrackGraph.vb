@@ -97,6 +97,7 @@ Module MOD_TrackGraph
             Catch ex As Exception
 
             End Try
+            GRP.Dispose()
 
         End Sub
 
@@ -146,6 +147,7 @@ Module MOD_TrackGraph
             Catch ex As Exception
 
             End Try
+            GRP.Dispose()
 
         End Sub
 
@@ -245,7 +247,7 @@ Module MOD_TrackGraph
             Try
                 Dim n As Integer = VALI.GetUpperBound(0)
 
-                ResetPoints(n)
+                ResetPoints(2 * n + 1)
                 ' Theta is the angle returned for the end points, turned a quarter turn. pX and pY
                 ' therefore step TrackWidth pixels across the line.
                 Dim Theta As Double = Mod_Math.FindAnglefromX(x1(n), z1(n), x1(0), z1(0))
@@ -267,7 +269,7 @@ Module MOD_TrackGraph
                     y1i = Yo + (MyG.Ymax - z1(i)) * SCLy + VALI(i) * SCLDraw * Math.Sin(Theta) + Offset * Math.Sin(Theta) * SCLy + pY
 
                     x1i = Xo + (x1(i) - MyG.Xmin) * SCLx - VALI(i) * SCLDraw * Math.Cos(Theta) - Offset * Math.Cos(Theta) * SCLx - pX
-                    Dim j As Integer
+                    Dim j As Integer = 2 * i
 
                     TrackVal(j) = VALI(i)
                     Xpixel(j) = x1i + pX : Ypixel(j) = y1i - pY
@@ -312,6 +314,7 @@ Module MOD_TrackGraph
             Catch ex As Exception
 
             End Try
+            MyFont.Dispose()
 
         End Sub
         Public Sub SetFromRotatedGraph(ByRef grp As System.Drawing.Drawing2D.GraphicsPath, ByRef x1() As Double, ByRef _
