@@ -558,8 +558,10 @@ Module MOD_TrainLoadCalculator
             ' and line loads become PointLoadSoil.
             If T.HasEmbankment And T.EmbankTrain_DistributeToBase Then
                 For i = 0 To SurcQ.GetUpperBound(0)
+                    ' tempUserCode holds one code per stage, so each stage takes its own F_LV,
+                    ' once.
                     For k = 0 To tempUserCode.Count - 1
-                        SurcQ(i).MultiplyLoads(allSCF(i))
+                        SurcQ(i).MultiplyLoads(allSCF(2 * k), k)
                     Next
                     ' Each surcharge carries every stage written in the stage loop.
                     Loads.Add(New DistributedLoadSoil(SurcQ(i)))
