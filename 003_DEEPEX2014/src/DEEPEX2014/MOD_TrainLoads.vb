@@ -105,8 +105,6 @@ Public Module MOD_TrainLoads
             Trains.Clear()
             If MyI.UnitSystem <> 1 Then
                 Dim MyU As UnitConversion = DetermineUnitConvertor(1, MyI.UnitSystem)
-                Embank_TopWidth *= MyU.L
-                Embank_TopWidth = Math.Round(Embank_TopWidth, MyU.rL)
                 StartingDistance *= MyU.L
                 StartingDistance = Math.Round(StartingDistance, MyU.rL)
                 gBall *= MyU.g
@@ -672,10 +670,13 @@ Public Module MOD_TrainLoads
                 gBall = Math.Round(gBall, MyU.rg)
             End If
             gammaBallast = gBall
+            HasEmbankment = OptSetEmbankment
             MyTR1 = TrainTracks.E80(MyI)
+            MyTR1.SetCTA_Crane(MyI)
             MyTR1.x = -MyTR1.w / 2 - StartingDistance / 2
             Trains.Add(MyTR1)
             MyTR2 = TrainTracks.E80(MyI)
+            MyTR2.SetCTA_Normal(MyI)
             MyTR2.x = MyTR1.w / 2 + StartingDistance / 2
             Trains.Add(MyTR2)
         End Sub
@@ -1100,6 +1101,7 @@ Public Module MOD_TrainLoads
                 If T.IsActive([iS]) = True Then
                     Dim MyBrush As New Drawing2D.HatchBrush(Drawing2D.HatchStyle.Weave, Color.LightGray)
                     g.FillPath(MyBrush, GP1)
+                    MyBrush.Dispose()
                 End If
                 g.DrawPath(pen1, GP1)
                 T.DetectPath.GRP.AddPath(GP1, False)
@@ -1151,6 +1153,7 @@ Public Module MOD_TrainLoads
                     Next
                 End If
             End If
+            pen1.Dispose() : pen11.Dispose() : GP1.Dispose()
         End Sub
         Public Shared Sub DrawTrainSectionAtXY(ByRef g As Graphics, ByRef MyG As GraphSetting, ByRef T As TrainSection, ByRef Xref As Double, ByRef Yref As Double, ByRef Xo As Integer, ByRef Yo As Integer, ByRef MyPen As Pen, ByRef MyGRPdet As Drawing2D.GraphicsPath, ByRef DES As String)
             'v 6t3: 1.37,  load structures drawn from sample, not real time
@@ -1168,6 +1171,7 @@ Public Module MOD_TrainLoads
             GP.AddLines(PTS) : GP.CloseFigure()
             g.DrawPath(MyPen, GP)
             MyGRPdet.AddPath(GP, False)
+            GP.Dispose()
             'ADD DESCRIPTION
             '********************************
             Dim mnY As Integer = PTS(0).Y
@@ -1194,7 +1198,7 @@ Public Module MOD_TrainLoads
                 TC.DetectPath.GRP = New Drawing2D.GraphicsPath
                 ' The stage is clamped per holder to that holder's last IsActive entry.
                 [iS] = Math.Min(MyN1, TC.IsActive.Count - 1)
-                If TC.IsActive([iS]) = True Then pen1.Color = Color.Red : pen1.Width = 2
+                If TC.IsActive([iS]) = True Then pen1.Color = Color.Red : pen1.Width = 2 Else pen1.Color = Color.Gray : pen1.Width = 1
                 '***************
                 Dim xV As List(Of Double) = TC.T.GetListOfTrackPositions(TC.x)
                 Dim ATS As TrainSection = TrainSection.GetTrainSectionByTag(TC.T.TrainSectionTag, TrainSections)
