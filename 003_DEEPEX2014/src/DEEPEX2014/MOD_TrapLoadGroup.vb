@@ -116,27 +116,27 @@ Public Module MOD_TrapLoadGroup
             Next
 
             For iL = 0 To myLoads.Count - 1
-                ' When the positive-direction total is the larger, every load takes its
+                ' When the positive-direction total is the larger in magnitude, every load takes its
                 ' positive-direction factor, otherwise its negative-direction factor. All loads in
                 ' the stage are factored together, never mixed. The factor is picked from the sign
-                ' of the load's own resultant, and the returned value carries that sign. Example:
+                ' of the load's own resultant, and the intensity keeps its own sign. Example:
                 ' sign +1, maxC 1.35 and Qxs 10 give 13.5.
-                If s2 < s1 Then
-                    Combinations(iL).Qxs(nstage) = myLoads(iL).CalculateStageLoad(Math.Sign(myLoads(iL).ForceHor(nstage)), S, 1) * myLoads(iL).Qxs(nstage)
-                    Combinations(iL).Qxf(nstage) = myLoads(iL).CalculateStageLoad(Math.Sign(myLoads(iL).ForceHor(nstage)), S, 1) * myLoads(iL).Qxf(nstage)
+                If Math.Abs(s2) < Math.Abs(s1) Then
+                    Combinations(iL).Qxs(nstage) = Math.Abs(myLoads(iL).CalculateStageLoad(If(CDbl(myLoads(iL).ForceHor(nstage)) < 0, -1.0, 1.0), S, 1)) * myLoads(iL).Qxs(nstage)
+                    Combinations(iL).Qxf(nstage) = Math.Abs(myLoads(iL).CalculateStageLoad(If(CDbl(myLoads(iL).ForceHor(nstage)) < 0, -1.0, 1.0), S, 1)) * myLoads(iL).Qxf(nstage)
                 Else
-                    Combinations(iL).Qxs(nstage) = myLoads(iL).CalculateStageLoad(Math.Sign(myLoads(iL).ForceHor(nstage)), S, -1) * myLoads(iL).Qxs(nstage)
-                    Combinations(iL).Qxf(nstage) = myLoads(iL).CalculateStageLoad(Math.Sign(myLoads(iL).ForceHor(nstage)), S, -1) * myLoads(iL).Qxf(nstage)
+                    Combinations(iL).Qxs(nstage) = Math.Abs(myLoads(iL).CalculateStageLoad(If(CDbl(myLoads(iL).ForceHor(nstage)) < 0, -1.0, 1.0), S, -1)) * myLoads(iL).Qxs(nstage)
+                    Combinations(iL).Qxf(nstage) = Math.Abs(myLoads(iL).CalculateStageLoad(If(CDbl(myLoads(iL).ForceHor(nstage)) < 0, -1.0, 1.0), S, -1)) * myLoads(iL).Qxf(nstage)
 
                 End If
                 ' The vertical intensities get the same treatment as the horizontal ones, using
                 ' the vertical totals f1 and f2 and the sign of ForceVer.
-                If f2 < f1 Then
-                    Combinations(iL).Qzs(nstage) = myLoads(iL).CalculateStageLoad(Math.Sign(myLoads(iL).ForceVer(nstage)), S, 1) * myLoads(iL).Qzs(nstage)
-                    Combinations(iL).Qzf(nstage) = myLoads(iL).CalculateStageLoad(Math.Sign(myLoads(iL).ForceVer(nstage)), S, 1) * myLoads(iL).Qzf(nstage)
+                If Math.Abs(f2) < Math.Abs(f1) Then
+                    Combinations(iL).Qzs(nstage) = Math.Abs(myLoads(iL).CalculateStageLoad(If(CDbl(myLoads(iL).ForceVer(nstage)) < 0, -1.0, 1.0), S, 1)) * myLoads(iL).Qzs(nstage)
+                    Combinations(iL).Qzf(nstage) = Math.Abs(myLoads(iL).CalculateStageLoad(If(CDbl(myLoads(iL).ForceVer(nstage)) < 0, -1.0, 1.0), S, 1)) * myLoads(iL).Qzf(nstage)
                 Else
-                    Combinations(iL).Qzs(nstage) = myLoads(iL).CalculateStageLoad(Math.Sign(myLoads(iL).ForceVer(nstage)), S, -1) * myLoads(iL).Qzs(nstage)
-                    Combinations(iL).Qzf(nstage) = myLoads(iL).CalculateStageLoad(Math.Sign(myLoads(iL).ForceVer(nstage)), S, -1) * myLoads(iL).Qzf(nstage)
+                    Combinations(iL).Qzs(nstage) = Math.Abs(myLoads(iL).CalculateStageLoad(If(CDbl(myLoads(iL).ForceVer(nstage)) < 0, -1.0, 1.0), S, -1)) * myLoads(iL).Qzs(nstage)
+                    Combinations(iL).Qzf(nstage) = Math.Abs(myLoads(iL).CalculateStageLoad(If(CDbl(myLoads(iL).ForceVer(nstage)) < 0, -1.0, 1.0), S, -1)) * myLoads(iL).Qzf(nstage)
                 End If
             Next
 
@@ -216,6 +216,7 @@ Public Module MOD_TrapLoadGroup
 
             Next
             'B2 =max load
+            If b2 = 0 Then b2 = 1
             For iL = 0 To Combinations.Count - 1
                 If Combinations(iL).IsSameAllStages Then
                     iStage = 0
@@ -309,11 +310,14 @@ Public Module MOD_TrapLoadGroup
                     h = g.MeasureString(TXT, MyFont).Height
 
                     g.DrawString(TXT, MyFont, brush1, New RectangleF(CSng(ppL1.X - 1.3 * W), CSng(ppL1.Y - h / 2), CSng(W), CSng(h)))
+                    brush1.Dispose()
 
                 End If
 
             Next
 
+            penP.Dispose()
+            brushP.Dispose()
         End Sub
         Sub drawTrapLoad(ByRef g As Graphics, ByRef p1 As Point, ByRef p2 As Point, ByRef p3 As Point, ByRef p4 As Point, ByVal MyPen As Pen, ByRef MyFont As Font)
             Dim myPenLeader As New Pen(System.Drawing.Color.Red, 2)
@@ -323,7 +327,8 @@ Public Module MOD_TrapLoadGroup
             myPath.AddLine(0, 0, 2, -2)
             myPath.AddLine(0, 0, -2, -2)
             myPath.AddLine(-2, -2, 2, -2)
-            myPenLeader.CustomEndCap = New Drawing2D.CustomLineCap(myPath, Nothing)
+            Dim myCap As New Drawing2D.CustomLineCap(myPath, Nothing)
+            myPenLeader.CustomEndCap = myCap
             ' The fill colour has a fixed alpha of 128, so the area stays see-through whatever
             ' ShowTransparentB says.
             Dim b1 As New SolidBrush(Color.FromArgb(128, 200, 200, 0))
@@ -336,6 +341,10 @@ Public Module MOD_TrapLoadGroup
             g.DrawLine(MyPen, p2, p4)
             g.DrawLine(myPenLeader, p3, p4)
             g.DrawLine(MyPen, p1, p3)
+            b1.Dispose()
+            myCap.Dispose()
+            myPath.Dispose()
+            myPenLeader.Dispose()
 
         End Sub
         Sub WriteToXML(ByRef x As XmlWriter, ByRef ID As String)
@@ -862,13 +871,13 @@ Public Module MOD_TrapLoadGroup
             On Error Resume Next
             Dim iL As Integer
 
-            ' Intensities are scaled by U.F * U.L and depths by U.L. Rounding happens only after
+            ' Intensities are scaled by U.F / U.L and depths by U.L. Rounding happens only after
             ' every stage has been converted.
             For iL = 0 To Qxf.GetUpperBound(0)
-                Qxf(iL) *= (U.F * U.L)
-                Qxs(iL) *= (U.F * U.L)
-                Qzs(iL) *= (U.F * U.L)
-                Qzf(iL) *= (U.F * U.L)
+                Qxf(iL) *= (U.F / U.L)
+                Qxs(iL) *= (U.F / U.L)
+                Qzs(iL) *= (U.F / U.L)
+                Qzf(iL) *= (U.F / U.L)
                 Li(iL) *= (U.L)
                 Lf(iL) *= (U.L)
 
@@ -1023,6 +1032,8 @@ Public Module MOD_TrapLoadGroup
                         Name = xmNode.InnerText
                     Case "x"
                         x = xmNode.InnerText
+                    Case "y"
+                        y = xmNode.InnerText
                     Case "z"
                         z = xmNode.InnerText
                     Case "IsPermanent"
