@@ -478,7 +478,7 @@ Module MOD_TriaxialStrengthEstimation
                             ReDim Preserve W_array(0 To iSum)
                             f_ARRAY(iSum) = TEST_FR
                             c_array(iSum) = Cohesion
-                            W_array(iSum) = Math.Abs(T(iBACK).pf - T(iCurr).pf)
+                            W_array(iSum) = Math.Abs(0.0# - T(iCurr).pf)
                             Sum_w += W_array(iSum)
                         End If
 
