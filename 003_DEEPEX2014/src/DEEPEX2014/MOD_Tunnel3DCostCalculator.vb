@@ -455,7 +455,7 @@ Module MOD_Tunnel3DCostCalculator
 
                 'TRY ADDING AT L
 
-                Dim ndL = p.PT(p.PT.Count - 1).Clone
+                Dim ndL = p.PT(i2).Clone
                 np.Add(New Node3D With {.X = ndL.X, .Y = ndL.Y, .Z = ndL.Z})
 
                 Dim bL = MySection.GenerateBoringAtX(MyL - 0.1)
