@@ -171,7 +171,7 @@ Partial Module MOD_Tunnels
                         Mod_Math.ArraySetVal(FS, FSwall)
                         Dim Loads(1) As MOD_Loads.BeamLoad
                         Dim iLoad1 As Integer = Mod_Math.DoubleArray_FindMaxPoint(res.Mi, iCrit)
-                        Dim iLoad2 As Integer = Mod_Math.DoubleArray_FindMaxPoint(res.Mi, iCrit)
+                        Dim iLoad2 As Integer = Mod_Math.DoubleArray_FindMinPoint(res.Mi, iCrit)
                         ' Moments and axial forces are per unit width as well and are scaled the
                         ' same way as MinAs.
                         Loads(0).Mx = res.Mi(iLoad1, iCrit) * CS.Bf * DS.ProjectInfo.ConvDX
@@ -307,7 +307,6 @@ Partial Module MOD_Tunnels
                 ' final lining.
                 If o.HAS_INITIAL_PROP Then
                     aSeg.linings.Add(New segmentLining("Initial lining", o.LiningId_Initial))
-                    SegList.Add(aSeg)
                 End If
                 aSeg.linings.Add(New segmentLining("Final lining", o.LiningId_final))
                 SegList.Add(aSeg)
