@@ -250,16 +250,15 @@ Partial Module MOD_Tunnels
             w.WriteStartElement("TunnelInstance")
             w.WriteAttributeString("ID", ID)
 
-            ' Numbers and booleans go through implicit string conversion, which uses the current
-            ' culture. ReadXML converts back the same way, so files written and read under
-            ' different cultures may not round-trip.
+            ' Decimal numbers are written in the invariant culture, and ReadXML reads them back
+            ' the same way. Integers and booleans go through implicit string conversion.
             w.WriteElementString("Name", Name)
             w.WriteElementString("Tag", Tag)
-            w.WriteElementString("x", x)
-            w.WriteElementString("z", z)
+            w.WriteElementString("x", x.ToString(System.Globalization.CultureInfo.InvariantCulture))
+            w.WriteElementString("z", z.ToString(System.Globalization.CultureInfo.InvariantCulture))
 
             w.WriteElementString("WaterBoundaries", WaterBoundaries)
-            w.WriteElementString("Rinter", Rinter)
+            w.WriteElementString("Rinter", Rinter.ToString(System.Globalization.CultureInfo.InvariantCulture))
 
             w.WriteElementString("SectionTag", SectionTag)
 
@@ -299,17 +298,17 @@ Partial Module MOD_Tunnels
 
             MOD_XML.WriteDoubleListToXML(w, "GasketOffsets", GasketOffsets, "list")
 
-            w.WriteElementString("GasketRelaxationPercent", GasketRelaxationPercent)
-            w.WriteElementString("GasketMaxDXSLS", GasketMaxDXSLS)
+            w.WriteElementString("GasketRelaxationPercent", GasketRelaxationPercent.ToString(System.Globalization.CultureInfo.InvariantCulture))
+            w.WriteElementString("GasketMaxDXSLS", GasketMaxDXSLS.ToString(System.Globalization.CultureInfo.InvariantCulture))
 
             w.WriteElementString("SpecifyTrackBaseRotation", SpecifyTrackBaseRotation)
-            w.WriteElementString("UserDefinedTrackBaseRotation", UserDefinedTrackBaseRotation)
+            w.WriteElementString("UserDefinedTrackBaseRotation", UserDefinedTrackBaseRotation.ToString(System.Globalization.CultureInfo.InvariantCulture))
 
             MOD_TrainLoads.TrainStageHolder.WriteXMLlist(w, Trains, "Trains", "Trains")
 
             TunnelFireOptions.WriteXMLlist(w, FireOptions, "Fire", "FireOptions")
 
-            w.WriteElementString("MinSegmentOffsetDX", MinSegmentOffsetDX)
+            w.WriteElementString("MinSegmentOffsetDX", MinSegmentOffsetDX.ToString(System.Globalization.CultureInfo.InvariantCulture))
 
 
             N = -1
@@ -345,13 +344,13 @@ Partial Module MOD_Tunnels
                     Case "Tag"
                         Tag = chldNode.InnerText
                     Case "x"
-                        x = chldNode.InnerText
+                        x = ReadXmlDouble(chldNode.InnerText)
                     Case "z"
-                        z = chldNode.InnerText
+                        z = ReadXmlDouble(chldNode.InnerText)
                     Case "WaterBoundaries"
                         WaterBoundaries = chldNode.InnerText
                     Case "Rinter"
-                        Rinter = chldNode.InnerText
+                        Rinter = ReadXmlDouble(chldNode.InnerText)
                     Case "SectionTag"
                         SectionTag = chldNode.InnerText
                     Case "TBM_PROFILE_TAG"
@@ -383,14 +382,14 @@ Partial Module MOD_Tunnels
                     Case "GasketOffsets"
                         MOD_XML.ReadDoubleListFromXML(chldNode, GasketOffsets)
                     Case "GasketRelaxationPercent"
-                        GasketRelaxationPercent = chldNode.InnerText
+                        GasketRelaxationPercent = ReadXmlDouble(chldNode.InnerText)
                     Case "GasketMaxDXSLS"
-                        GasketMaxDXSLS = chldNode.InnerText
+                        GasketMaxDXSLS = ReadXmlDouble(chldNode.InnerText)
 
                     Case "SpecifyTrackBaseRotation"
                         SpecifyTrackBaseRotation = chldNode.InnerText
                     Case "UserDefinedTrackBaseRotation"
-                        UserDefinedTrackBaseRotation = chldNode.InnerText
+                        UserDefinedTrackBaseRotation = ReadXmlDouble(chldNode.InnerText)
 
                     Case "Trains"
                         TrainStageHolder.ReadXMLlist(chldNode.ChildNodes, Trains)
@@ -398,7 +397,7 @@ Partial Module MOD_Tunnels
                         TunnelFireOptions.ReadXMLlist(chldNode.ChildNodes, FireOptions)
 
                     Case "MinSegmentOffsetDX"
-                        MinSegmentOffsetDX = chldNode.InnerText
+                        MinSegmentOffsetDX = ReadXmlDouble(chldNode.InnerText)
 
                     Case "InternalLineLoads"
                         Dim SP As New TunnelInternalLoad
@@ -409,6 +408,16 @@ Partial Module MOD_Tunnels
 
 
         End Sub
+
+        ''' <summary>
+        ''' Reads a decimal number in the invariant culture, falling back to the current culture
+        ''' for files written with it.
+        ''' </summary>
+        Private Shared Function ReadXmlDouble(ByVal s As String) As Double
+            Dim v As Double
+            If Double.TryParse(s, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, v) Then Return v
+            Return CDbl(s)
+        End Function
 
         ''' <summary>
         ''' Regions whose REG is Nothing cannot be hit. The first region containing the point ends
