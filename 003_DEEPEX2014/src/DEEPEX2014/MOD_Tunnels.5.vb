@@ -170,16 +170,20 @@ Partial Module MOD_Tunnels
             Dim IndMax As Integer = -1
             If StiffnessParam Is Nothing Then Return Nothing
             If StiffnessParam.Count = 0 Then Return Nothing
-            ' nfil holds positions in StiffnessParam, not stage numbers. Whatever List_FindMAX
-            ' returns from it is used as a position below, so the result depends on list order
-            ' rather than on MyN values.
+            ' nfil holds positions in StiffnessParam, not stage numbers. Among them, the position
+            ' with the highest MyN is used below, so the result does not depend on list order.
             Dim nfil As New List(Of Integer)
             For i = 0 To StiffnessParam.Count - 1
                 If StiffnessParam(i).MyN <= MyN Then
                     nfil.Add(i)
                 End If
             Next
-            If nfil.Count > 0 Then IndMax = CInt(List_FindMAX(nfil))
+            For Each k In nfil
+                If StiffnessParam(k).MyN > MyNmax Then
+                    MyNmax = StiffnessParam(k).MyN
+                    IndMax = k
+                End If
+            Next
             If IndMax >= 0 Then
                 Return StiffnessParam(IndMax).Clone
             Else
@@ -204,7 +208,7 @@ Partial Module MOD_Tunnels
             If Me.IsActive(MyN) = False Then Exit Sub
             Dim xM As Double = x
             Dim yM As Double = z
-            Dim sb As New SolidBrush(Color.Black)
+            Dim sb As Brush = Brushes.Black
             If calcSoilLoss IsNot Nothing Then
                 If calcSoilLoss.Count > 0 Then
                     ' calcSoilLoss and FlowRate are indexed by stage, so they need more than MyN
@@ -224,10 +228,10 @@ Partial Module MOD_Tunnels
                         MSU = " lt/min/"
                     End If
                     ' With 3 decimals, values under 0.001 would round to 0. Such values are shown
-                    ' unscaled with a per-day label instead. Example: 0.0004 would otherwise
-                    ' display as 0.
+                    ' as a per-day rate with a per-day label instead. Example: 0.0004 would
+                    ' otherwise display as 0.
                     If FlowRate(MyN) < 1 / 10 ^ mdec Then
-                        ccu = 1
+                        ccu = ccu * 1440
                         MSU = MSU.Replace("min", "day")
                     End If
                     ' Screen y uses (Ymax - z) because z increases upward while screen y increases
@@ -682,6 +686,7 @@ L0:
             Next
             Draw_Along_PointsTun2CAP(segid, g, MyG, SCLDraw, Xo, Yo, MyFillBrush, PenCap, Offset, MyV, MyV3, MyI.RoundDX, MyI.UnitM & "/" & MyI.UnitL, False, True, 2)
 L0:
+            If PenCap IsNot Nothing Then PenCap.Dispose()
         End Sub
 
 
