@@ -150,6 +150,10 @@ Partial Module MOD_Tunnels
                 End If
 
             End If
+            b.Dispose()
+            c.Dispose()
+            SB.Dispose()
+            If triangleUpperRight IsNot Nothing Then triangleUpperRight.Dispose()
         End Sub
 
         ''' <summary>
@@ -483,6 +487,10 @@ L0:
             End Try
             ' Runs even when the outline failed, since it sits outside the Try.
             If Show_MinMaxB Then PlotValuesLocalMaximaMin(x, y, g, MyG, SCLDraw, Xo, Yo, MyFillBrush, MyPen, Offset, VALI, VALJ, iR, MyUnit, OptTypeValSwitch, fixAngle)
+            myFont.Dispose()
+            b.Dispose()
+            c.Dispose()
+            myPath.Dispose()
 
         End Sub
 
@@ -509,7 +517,7 @@ L0:
                 maxI = VALI.GetUpperBound(0)
 
                 For i = 0 To maxI - 1
-                    Dim myPath As New GraphicsPath
+                    Using myPath As New GraphicsPath
 
                     ' The first and last segments use their own normal at both ends.
                     If i = 0 Or i = maxI - 1 Then
@@ -593,6 +601,7 @@ L0:
                         myPath.CloseFigure()
                         g.DrawPath(MyPen, myPath)
                     End If
+                    End Using
 
                 Next
             Catch ex As Exception
