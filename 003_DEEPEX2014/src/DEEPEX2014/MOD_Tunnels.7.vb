@@ -123,6 +123,7 @@ Partial Public Class TunnelInstance
 
 
                     .DrawPath(MyPen, MyPath)
+                    MyPath.Dispose()
                 Next
             Catch ex As Exception
 
@@ -132,6 +133,9 @@ Partial Public Class TunnelInstance
             If Show_MinMaxB Then Me.PlotValuesLocalMaximaMin(MyX, MyY, g, MyG, SCLDraw, Xo, Yo, MyFillBrush, MyPen, Offset, VALI, VALJ, iR, MyUnit, OptTypeValSwitch, fixAngle)
 
         End With
+        MyBrushx.Dispose()
+        sysBrush2.Dispose()
+        sysbrushGround.Dispose()
 
     End Sub
 
@@ -328,11 +332,15 @@ Partial Public Class TunnelInstance
                 End If
 
 
+                MyPath.Dispose()
                 Next
             Catch ex As Exception
 
             End Try
             If Show_MinMaxB Then Me.PlotValuesLocalMaximaMin(MyX, MyY, g, MyG, SCLDraw, Xo, Yo, MyFillBrush, MyPen, Offset, VALI, VALJ, iR, MyUnit, OptTypeValSwitch, fixAngle)
+            MyBrushx.Dispose()
+            sysBrush2.Dispose()
+            sysbrushGround.Dispose()
 
     End Sub
 
@@ -391,6 +399,7 @@ Partial Public Class TunnelInstance
                     ' Reached only when no interior peak was labelled; both ends are then labelled
                     ' with VALJ, each only when it is nonzero.
                     i = 0
+                    angle = LabelAngle(X, Z, i, fixangle)
 
                     Dim ymaxl As Integer = Yo + (MyG.Ymax - Z(i)) * ScaleY + VALJ(i) * SCLDraw * Sin(angle) + Offset * Sin(angle) * ScaleY
                     Dim xmaxl As Integer = Xo + (X(i) - MyG.Xmin) * ScaleX - VALJ(i) * SCLDraw * Cos(angle) - Offset * Cos(angle) * ScaleX
@@ -402,6 +411,7 @@ Partial Public Class TunnelInstance
 
                     'PLOT THE LAST ONE
                     i = nrows
+                    angle = LabelAngle(X, Z, i, fixangle)
                     ymaxl = Yo + (MyG.Ymax - Z(i)) * ScaleY + VALJ(i) * SCLDraw * Sin(angle) + Offset * Sin(angle) * ScaleY
                     xmaxl = Xo + (X(i) - MyG.Xmin) * ScaleX - VALJ(i) * SCLDraw * Cos(angle) - Offset * Cos(angle) * ScaleX
                     If VALJ(i) <> 0 Then
@@ -411,8 +421,9 @@ Partial Public Class TunnelInstance
                     End If
                 Else
 
-                    If VALI(0) <> 0 Then
+                    If VALJ(0) <> 0 Then
                         i = 0
+                        angle = LabelAngle(X, Z, i, fixangle)
 
                         Dim ymaxl As Integer = Yo + (MyG.Ymax - Z(i)) * ScaleY + VALJ(i) * SCLDraw * Sin(angle) + Offset * Sin(angle) * ScaleY
                         Dim xmaxl As Integer = Xo + (X(i) - MyG.Xmin) * ScaleX - VALJ(i) * SCLDraw * Cos(angle) - Offset * Cos(angle) * ScaleX
@@ -423,6 +434,7 @@ Partial Public Class TunnelInstance
 
                     'PLOT THE LAST ONE
                     i = nrows
+                    angle = LabelAngle(X, Z, i, fixangle)
 
                     Dim ymaxl2 As Integer = Yo + (MyG.Ymax - Z(i)) * ScaleY + VALJ(i) * SCLDraw * Sin(angle) + Offset * Sin(angle) * ScaleY
                     Dim xmaxl2 As Integer = Xo + (X(i) - MyG.Xmin) * ScaleX - VALJ(i) * SCLDraw * Cos(angle) - Offset * Cos(angle) * ScaleX
@@ -441,6 +453,7 @@ Partial Public Class TunnelInstance
                 'PLOT THE FIRST ONE AS CLOSE OR OPEN
 
                 i1 = 0
+                angle = LabelAngle(X, Z, i1, fixangle)
                 Dim ymaxl2 As Integer = Yo + (MyG.Ymax - Z(i1)) * ScaleY + VALJ(i1) * SCLDraw * Sin(angle) + Offset * Sin(angle) * ScaleY
                 Dim xmaxl2 As Integer = Xo + (X(i1) - MyG.Xmin) * ScaleX - VALJ(i1) * SCLDraw * Cos(angle) - Offset * Cos(angle) * ScaleX
                 'add the text there if the values are differnt and report them
@@ -451,6 +464,7 @@ Partial Public Class TunnelInstance
                     ' Only points where the two values differ get labels here. Both values are
                     ' then drawn at the same point, each at its own tip.
                     If VALI(i) <> VALJ(i) Then
+                        angle = LabelAngle(X, Z, i, fixangle)
                         ymaxl2 = Yo + (MyG.Ymax - Z(i)) * ScaleY + VALI(i) * SCLDraw * Sin(angle) + Offset * Sin(angle) * ScaleY
                         xmaxl2 = Xo + (X(i) - MyG.Xmin) * ScaleX - VALI(i) * SCLDraw * Cos(angle) - Offset * Cos(angle) * ScaleX
                         'add the text there if the values are differnt and report them
@@ -470,6 +484,7 @@ Partial Public Class TunnelInstance
                 Next
                 'PLOT THE LAST ONE
                 i1 = nrows
+                angle = LabelAngle(X, Z, i1, fixangle)
 
                 ymaxl2 = Yo + (MyG.Ymax - Z(i1)) * ScaleY + VALI(i1) * SCLDraw * Sin(angle) + Offset * Sin(angle) * ScaleY
                 xmaxl2 = Xo + (X(i1) - MyG.Xmin) * ScaleX - VALI(i1) * SCLDraw * Cos(angle) - Offset * Cos(angle) * ScaleX
@@ -485,6 +500,17 @@ Partial Public Class TunnelInstance
         End Try
 
     End Sub
+
+    Private Function LabelAngle(ByRef X() As Double, ByRef Z() As Double, ByVal i As Integer, ByVal fixangle As Integer) As Double
+        Dim a As Double = 0
+        If fixangle = 0 Then
+            a = -PI / 2
+        ElseIf fixangle = 2 AndAlso Z.GetUpperBound(0) > 0 Then
+            If i >= Z.GetUpperBound(0) Then i = Z.GetUpperBound(0) - 1
+            a = FindAnglefromX(X(i + 1), Z(i + 1), X(i), Z(i))
+        End If
+        Return PI / 2 + a
+    End Function
 
     ''' <summary>
     ''' True as soon as any model region is active at stage MyN. With no regions it returns False.
