@@ -93,10 +93,10 @@ Partial Module MOD_Tunnels
 					maxFlow = Math.Max(maxFlow, Me.FlowRate(i) * MyCONV)
 				Next
 				' With 3 decimals, any flow below 0.001 would print as 0.000 in every stage, so
-				' the table then shows FlowRate as stored and the header switches from "min" to
+				' the table then shows the flow per day and the header switches from "min" to
 				' "day".
 				If maxFlow < 1 / (10.0R ^ MyROND) Then
-					MyCONV = 1
+					MyCONV = MyCONV * 1440.0R
 					MyTABstring(1, 0) = MyTABstring(1, 0).Replace("min", "day")
 				End If
 				For i As Integer = 0 To DS.GetNumberOfStages
@@ -487,7 +487,7 @@ Partial Module MOD_Tunnels
 				End If
 			Next
 			ArraySetVal(o.MyL.Z, z + o.OffsetFromCenterEL)
-			If Path_Segment_Intersect_List(SR.Cuts(0).pt, x - 10000, o.MyL.Z(0), x + 10000, z, Xint, Yint) Then
+			If Path_Segment_Intersect_List(SR.Cuts(0).pt, x - 10000, o.MyL.Z(0), x + 10000, o.MyL.Z(0), Xint, Yint) Then
 				' The leftmost or rightmost crossing of the lining sets X; if nothing crosses, X
 				' stays as it was.
 				If o.PositionLeft Then
