@@ -117,8 +117,8 @@ Partial Public Module MOD_Tunnels
         segment.actualsegment.n.Add(New MeshNode(0, -o.b / 2, 0, 0))
         segment.actualsegment.n.Add(New MeshNode(1, +o.b / 2, 0, 0))
 
-        ' r is the dome rise above H and a divisor in Rn, so it must be nonzero for Rn to be
-        ' finite.
+        ' r is the dome rise above H and a divisor in Rn. With r = 0 (a flat roof) the arc is
+        ' replaced by a straight line at H below.
         Dim R As Double = o.r
         Dim B1 = (o.b)
         Dim Zc = o.H 'ref to centre
@@ -140,6 +140,11 @@ Partial Public Module MOD_Tunnels
         For i As Integer = 0 To m Step 1
             X_c = X_1 + Rn * Math.Cos((Math.PI / 2) - Tetta + i / m * (2 * Tetta))
             y_c = Y_1 + Rn * Math.Sin((Math.PI / 2) - Tetta + i / m * (2 * Tetta))
+            If R = 0 Then
+                ' Flat roof: straight line from (b/2, H) to (-b/2, H).
+                X_c = B1 / 2 - i / m * B1
+                y_c = Zc
+            End If
             segment.actualsegment.n.Add(New MeshNode(i + 3, X_c, y_c, 0))
         Next 'creates dome
         ' Closes back on the first corner, reusing id 0.
@@ -164,6 +169,10 @@ Partial Public Module MOD_Tunnels
         For i As Integer = 1 To m - 1 Step 1
             X_c = X_1 + Rn * Math.Cos((Math.PI / 2) - Tetta + i / m * (2 * Tetta))
             y_c = Y_1 + Rn * Math.Sin((Math.PI / 2) - Tetta + i / m * (2 * Tetta))
+            If R = 0 Then
+                X_c = B1 / 2 - i / m * B1
+                y_c = Zc
+            End If
             polySegment.n.Add(New MeshNode(2 + i, X_c - o.b / 2, y_c, 0))
         Next 'creates dome
         polySegment.n.Add(New MeshNode(3 + m, -o.b / 2 - o.b / 2, o.H, 0))
