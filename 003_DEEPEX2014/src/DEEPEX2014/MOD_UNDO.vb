@@ -118,7 +118,8 @@ Module MOD_UNDO
             Dim PN As Integer = P.Count - 1
             If PN < 0 Then Exit Sub 'There are no items to restore.
             ' CurLevel is read before any entry is added below, so the restore uses the level that
-            ' was current on entry. A negative level is treated as 0.
+            ' was current on entry, shifted down when the oldest entry is dropped. A negative level
+            ' is treated as 0.
             Dim CurLevel As Integer = Me.CurrentLevel
             'Move the current level down one, if we have items to drop to.
             If CurLevel < 0 Then CurLevel = 0
@@ -138,6 +139,7 @@ Module MOD_UNDO
                 ' stay and a fifth drops entry 0.
                 If Me.P.Count - 1 > MaxLevel + 1 Then
                     Me.P.RemoveAt(0)
+                    CurLevel -= 1
                 End If
                 'Readjust the level.
                 CurrentLevel = Me.P.Count - 1
@@ -146,21 +148,23 @@ Module MOD_UNDO
             'Restore from current level.
             P(CurLevel).RestoreToProject(P3)
             'Move the current level backward.
-            CurrentLevel -= 1
-            ' Held at 0, so repeated undo keeps restoring the oldest entry. Example: entries 0 to
-            ' 2 with CurrentLevel 2 add entry 3, restore entry 2 and leave CurrentLevel at 2.
-            CurrentLevel = Math.Max(CurrentLevel, 0)
+            ' It points at the entry the next undo restores, so the entry shown is CurrentLevel + 1.
+            ' It may reach -1 after the oldest entry is restored; repeated undo then keeps
+            ' restoring entry 0. Example: entries 0 to 2 with CurrentLevel 2 add entry 3, restore
+            ' entry 2 and leave CurrentLevel at 1.
+            CurrentLevel = CurLevel - 1
         End Sub
         Public Sub RestoreFromNextLevel(ByRef P3 As Project3D_Deep)
             Dim PN As Integer = P.Count - 1
             If PN < 0 Then Exit Sub 'There are no items to restore.
             If Me.CurrentLevel > PN Then Exit Sub
             Dim CurLevel As Integer = Me.CurrentLevel
-            CurLevel += 1
+            ' The entry shown is CurrentLevel + 1, so redo restores the one after it.
+            CurLevel += 2
             ' Held at the newest index, so redo at the top re-applies that entry. Example: PN 3
-            ' with CurrentLevel 2 restores entry 3, and a further redo restores entry 3 again.
+            ' with CurrentLevel 1 restores entry 3, and a further redo restores entry 3 again.
             CurLevel = Math.Min(CurLevel, PN)
-            CurrentLevel = CurLevel
+            CurrentLevel = CurLevel - 1
             P(CurLevel).RestoreToProject(P3)
         End Sub
     End Class
