@@ -191,7 +191,7 @@ Module MOD_UnitConversions
         U(i).Dmm = 1
         U(i).E = 0.00980665
         U(i).F = 9.80665
-        U(i).fc = 0.0098065
+        U(i).fc = 0.00980665
         U(i).g = 9.80665
         U(i).I = 1.0
         U(i).L = 1.0
@@ -310,6 +310,7 @@ Module MOD_UnitConversions
             .c = U1.c / U2.c
             .D = U1.D / U2.D
             .Dx = U1.Dx / U2.Dx
+            .Dmm = U1.Dmm / U2.Dmm
             .E = U1.E / U2.E
             .F = U1.F / U2.F
             .fc = U1.fc / U2.fc
