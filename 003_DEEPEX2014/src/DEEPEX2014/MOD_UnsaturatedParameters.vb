@@ -645,9 +645,9 @@ Public Module MOD_UnsaturatedParameters
                 ' term1 * term3 equals term2, the VG suction at the transition. At Se = Se0' the
                 ' exponential factor is 1, so the two branches meet there.
                 Dim term3 As Double = term2 / (term1 * Math.Exp(0)) 'See_prime_0 = 0
-                ' Example: Se 1, Se0' 0.85 and lambda 2 give exp(0.3) = 1.35 times the transition
+                ' Example: Se 1, Se0' 0.85 and lambda 2 give exp(-0.3) = 0.74 times the transition
                 ' suction.
-                Dim term4 As Double = MVG_Lambda * (Se - MVG_Se0_Prime)
+                Dim term4 As Double = -MVG_Lambda * (Se - MVG_Se0_Prime)
                 Dim suction As Double = term1 * term3 * Math.Exp(term4)
                 Return suction
             Catch ex As Exception
