@@ -14,7 +14,7 @@ Module MOD_Updates
                     LastDate = ReadLastCheckDate(fname)
                     ' The check runs once at least StepDays days have passed since the stored
                     ' date.
-                    If LastDate.AddDays(StepDays).ToOADate <= Now.ToOADate Then
+                    If LastDate.AddDays(StepDays) <= Now Then
                         ' The date is written only after a check that did not throw, so a failed
                         ' check is retried on the next start.
                         CheckUpdates()
@@ -140,6 +140,11 @@ Module MOD_Updates
                     End If
                 End While
             Catch ex As Exception
+            Finally
+                Try
+                    FileClose(8)
+                Catch ex As Exception
+                End Try
             End Try
         End Function
     End Class
