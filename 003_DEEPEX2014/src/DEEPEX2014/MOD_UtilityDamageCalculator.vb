@@ -355,7 +355,9 @@ Module MOD_UtilityDamageCalculator
                     End If
                     MOD_BuildingDamageCalculator.iEX2 = Math.Min(MOD_BuildingDamageCalculator.iEX1 + ConstItems, .Count - 1)
                     MOD_BuildingDamageCalculator.BuildDamageThreaders.Add(New BuildingDamageCalculatorWithThreads With {.i1 = MOD_BuildingDamageCalculator.iEX1, .i2 = MOD_BuildingDamageCalculator.iEX2})
-                    ThreadList.Add(New System.Threading.Thread(AddressOf CalculateUtilityListForThread))
+                    Dim s1 As Integer = MOD_BuildingDamageCalculator.iEX1
+                    Dim s2 As Integer = MOD_BuildingDamageCalculator.iEX2
+                    ThreadList.Add(New System.Threading.Thread(Sub() CalculateUtilList(Project3D.LineDisplacementResults, GlobalSettlements3D, Project3D, ndtmSETTL, s1, s2)))
                     ThreadList.Item(iX).Priority = System.Threading.ThreadPriority.Highest
                     ThreadList.Item(iX).Start()
                     ModMain.wait(0.1)
@@ -468,6 +470,9 @@ Module MOD_UtilityDamageCalculator
                 iLs.OWNER_TYPE = 0
                 iLs.OwnerNameRef = o.Name
                 iLs.TAG_OWNER = o.TAG
+                iLs.TAG_OWNER2 = o.DamageProfileTag
+                iLs.DiamDX = o.DiameterDX
+                iLs.MAT_TYPE = o.MAT_TYPE
                 iLs.MyRef.Index1 = 0
 
                 IsNew = True
@@ -1120,7 +1125,7 @@ Module MOD_UtilityDamageCalculator
 
 
         ''' <summary>
-        ''' Worker entry point for GenerateAndCalculateForAllUtilsWithThreads. It must copy iEX1 and
+        ''' Runs CalculateUtilList on the slice held in iEX1 and iEX2. It must copy iEX1 and
         ''' iEX2 before the caller advances them. It works on the global Project3D and
         ''' GlobalSettlements3D, not on the caller's arguments.
         ''' </summary>
@@ -1152,6 +1157,7 @@ Module MOD_UtilityDamageCalculator
                 Dim ut As MOD_SubwayAlignment.SubwayAlignment = MOD_SubwayAlignment.SubwayAlignment.ReturnFromTag(P3.UtilityLines, VRES(iX).TAG_OWNER)
                 If ut IsNot Nothing Then
                     SetDamageCategoriesOneUtility(P3, VRES(iX).MAT_TYPE, VRES(iX), VRES(iX).DiamDX, VRES(iX).TAG_OWNER2, ut.PercentCondition)
+                    CalculateDamageCostsForOneUtility(P3, ut, VRES(iX))
 
                 End If
 
@@ -1247,6 +1253,8 @@ Module MOD_UtilityDamageCalculator
                     SetDamageCategoriesOneUtility(P3, VRES(iX).MAT_TYPE, VRES(iX), VRES(iX).DiamDX, VRES(iX).TAG_OWNER2, ut.PercentCondition)
 
                 End If
+                VRES(iX).SetMax()
+                If ut IsNot Nothing Then CalculateDamageCostsForOneUtility(P3, ut, VRES(iX))
                 BuildingDamageCalculatorWithThreads.Calculated.Add(iX)
             Next
 
@@ -1347,7 +1355,7 @@ Module MOD_UtilityDamageCalculator
             Next
         End Sub
         ''' <summary>
-        ''' RES.RES must hold at least one node. The polyline starts at node 0 even when it lies
+        ''' Nothing is drawn when RES.RES holds no node. The polyline starts at node 0 even when it lies
         ''' outside the view, and joins only nodes inside the view with Dxy above 0.01, so skipped
         ''' nodes are bridged by a straight segment.
         ''' </summary>
@@ -1361,6 +1369,7 @@ Module MOD_UtilityDamageCalculator
             End If
 
             Dim ConstDraw = Lmaxx * MyG.ScaleX / (GlobalSettlements3D.MaxDV)
+            If RES.RES.Count = 0 Then Exit Sub
 
             Dim I1 = 0
             Dim xPREC, YPREC As Single
@@ -1377,6 +1386,7 @@ Module MOD_UtilityDamageCalculator
 
                         Dim MyTPen As Pen = New Pen(colx, 2)
                         g.DrawLine(MyTPen, xPREC, YPREC, xC, yC)
+                        MyTPen.Dispose()
                         xPREC = xC
                         YPREC = yC
 
@@ -1408,6 +1418,7 @@ Module MOD_UtilityDamageCalculator
                     Dim MyBrush As SolidBrush = New SolidBrush(colx)
 
                     g.DrawString(Math.Round(RES.RES(I1).Displacement.Z, Project3D.GeneralInfo.RoundDX), MyFontSmall, MyBrush, xC, yC)
+                    MyBrush.Dispose()
                 Next
             End If
 
