@@ -881,7 +881,7 @@ NXT:
         End Function
         Public Sub IncreasePercentOfOtherSet(ByRef o1 As UtilityDamageProfileSet, Optional ByRef m As Double = 0.5)
             TensileStrainLimits.ValMax += o1.TensileStrainLimits.ValMax * m
-            CompressiveStrainLimits.ValMax *= m
+            CompressiveStrainLimits.ValMax += CompressiveStrainLimits.ValMax * m
             PullOutLimits.ValMax += PullOutLimits.ValMax * m
             JointRotation.ValMax += JointRotation.ValMax * m
             SettlementLimits.ValMax += SettlementLimits.ValMax * m
@@ -1167,7 +1167,12 @@ NXT:
             ' Only X values are rescaled. VALS is keyed by category, which has no unit, and is
             ' left alone.
             MultiplyX(ExcavationCost, Utemp)
-            MultiplyX(SizeCosts, Utemp)
+            ' Dpoint is a structure, so each point is copied out, scaled and stored back.
+            For iX As Integer = 0 To SizeCosts.Count - 1
+                Dim pt As Dpoint = SizeCosts(iX)
+                pt.X = Math.Round(pt.X * Utemp.D, 3)
+                SizeCosts(iX) = pt
+            Next
         End Sub
         Public Sub MultiplyX(ByRef l As List(Of Dpoint), ByRef U As UnitConversion)
             For Each E As Dpoint In l
