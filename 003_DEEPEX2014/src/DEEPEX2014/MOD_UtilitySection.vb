@@ -30,7 +30,7 @@ Public Module MOD_UtilitySection
             Return Li
         End Function
         Public Function Clone(OptCopyTags As Boolean) As UtilitySection
-            Dim P = New UtilitySection(OptCopyTags)
+            Dim P = New UtilitySection(False)
             P.TYPE = Me.TYPE
             P.MATERIAL_NAME = Me.MATERIAL_NAME
             P.BM = Me.BM
