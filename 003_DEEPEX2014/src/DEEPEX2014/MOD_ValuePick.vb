@@ -83,7 +83,10 @@ Module MOD_ValuePick
                     mm = mm
 
                 End Try
+                gp.Dispose()
         End Select
+        FRpen.Dispose()
+        BackRushX.Dispose()
     End Sub
 
 
@@ -630,6 +633,8 @@ Module MOD_ValuePick
                         YP(i2).X = x1
                         YP(i2).Y = y1
                         CP(i2) = bm.GetPixel(x1, y1)
+                        j2 = CInt(x1)
+                        j1 = CInt(y1)
 
                         f = False
 
@@ -755,7 +760,7 @@ gg:
 
 CheckMax:
             If ValComp > ValMaxS And Result Then
-                tempECHO = "Value exceeds maximum in chart " & ValMax
+                tempECHO = "Value exceeds maximum in chart " & ValMaxS
                 Result = False
             End If
             Return Result
@@ -969,16 +974,18 @@ errmsg:
             If XvalIsInX = True Then
                 p.AddLine(Xcp, Ycp, XmaxP, Ycp)
                 p.AddLine(XmaxP, Ycp, XmaxP, YmaxP)
-                p.AddLine(XmaxP, Ycp, Xcp, Ycp)
+                p.AddLine(XmaxP, YmaxP, Xcp, Ycp)
             Else
                 p.AddLine(Xcp, Ycp, Xcp, YmaxP)
                 p.AddLine(Xcp, YmaxP, XmaxP, YmaxP)
-                p.AddLine(XmaxP, Ycp, Xcp, Ycp)
+                p.AddLine(XmaxP, YmaxP, Xcp, Ycp)
             End If
             p.CloseFigure()
             Dim brush As New SolidBrush(MyC)
 
             g.FillPath(brush, p)
+            brush.Dispose()
+            p.Dispose()
         End Sub
 
     End Class
