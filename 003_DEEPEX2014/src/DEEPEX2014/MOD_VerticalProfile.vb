@@ -75,7 +75,7 @@ Public Module MOD_VerticalProfile
             ' An empty profile has no position label.
             If Segment.Count = 0 Then Return ""
             Dim S As String = Math.Round(Segment(0).PT1.STATION, 1)
-            Dim E As String = Math.Round(Segment(Segment.Count - 1).PT1.STATION, 1)
+            Dim E As String = Math.Round(Segment(Segment.Count - 1).PT2.STATION, 1)
             Return "ST: " & S & " to " & E
         End Function
         Public Sub SetElevations()
@@ -193,9 +193,8 @@ Public Module MOD_VerticalProfile
                         L(i).PT1.POS.Z = L(i - 1).PT2.POS.Z
                     End If
                 End If
-                ' Only lines that have both a previous and a next line receive the next line here;
-                ' the others get Nothing.
-                If i < vEnd And i > 0 Then
+                ' Every line that has a next line receives it here; the last line gets Nothing.
+                If i < vEnd Then
                     L(i).SetElevationsEnd(L(i + 1))
                 Else
                     L(i).SetElevationsEnd(Nothing)
