@@ -246,7 +246,7 @@ Partial Module MOD_WallElements
             ' at 0.
             Select Case WSEC(WallProperty(0)).WallType
                 Case WallTypeOptions.CFA, WallTypeOptions.DrivenPileWall, WallTypeOptions.UserDefined
-                    If Not MyWREF.UsePileOffset Then
+                    If Not WSEC(WallProperty(0)).UsePileOffset Then
                         tempxEprev = WSEC(WallProperty(0)).W
                     Else
                         tempxEprev = WSEC(WallProperty(0)).W + WSEC(WallProperty(0)).PileOffset
@@ -344,7 +344,7 @@ Partial Module MOD_WallElements
                 MsgBox(ex.ToString)
             End Try
 
-            ' tempFS is set once here and not reset per stage.
+            ' tempFS starts at 1 and is reset for each stage.
             Dim tempFS As Double = 1
             Dim UseWallFS As Boolean = False
             Dim tempFSdrive As Double = 1
@@ -357,6 +357,7 @@ Partial Module MOD_WallElements
 
                 For MyN = 0 To NST
                     UseWallFS = False
+                    tempFS = 1
                     'find the factor of safety for this stage
                     If DS.Staging(0).S(MyN).UseWallFS Then
                         UseWallFS = True
@@ -435,6 +436,7 @@ Partial Module MOD_WallElements
             For MyN = 0 To NST
                 If Me.IsActive(MyN) = False Then Continue For
                 If STAGE(MyN) = False Then Continue For
+                WP = Me.WallProperty(MyN)
                 '###derive the stage specific factor of safety
                 tempFS = 1
                 UseWallFS = False
