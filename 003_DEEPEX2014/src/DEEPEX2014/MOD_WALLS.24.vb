@@ -214,7 +214,7 @@ Partial Module MOD_Walls
                             P3d.I2 = P3d.I1 / 100
                             P3d.E2 = ReturnEquivalentE(B, P3d.I2, P3d.d)
                             P3d.I12 = P3d.I1 * 2
-                            P3d.A2 = w.W
+                            P3d.A13 = w.W
                             P3d.A2 = P3d.A1 / 1000
 
                         Case Muro_Method.MURO_DINPLATE
@@ -352,6 +352,7 @@ Partial Module MOD_Walls
             P3d.I12 = P3d.I1
             P3d.A12 = P3d.A1
             P3d.A23 = P3d.A1
+            P3d.A13 = P3d.A1
 
             P3d.gamma = mat.g
 
