@@ -232,12 +232,14 @@ Partial Module MOD_WaleBeams
             zc = zc * Sin(Ang)
             If UseHydraulicWalers Then
                 ' The angle is zeroed before the step offsets are computed, so hydraulic beams
-                ' stack with no x step and a z step of Clear_i+H_Height. The arm xc, zc still uses
-                ' the tilted angle.
+                ' stack with no x step and a z step of Clear_i+H_Height. The arm xc, zc is set
+                ' from the same zero angle and step.
                 Ang = 0
                 If nBeamsH > 1 Then
                     xb = (Clear_i + H_Height) * Sin(Ang)
                     zb = (Clear_i + H_Height) * Cos(Ang)
+                    xc = (nBeamsH - 1) * (Clear_i + H_Height) / 2
+                    zc = 0
 
 
                     x(0) = MySP.X - zc
@@ -315,6 +317,7 @@ Partial Module MOD_WaleBeams
                     End If
                     Dim MyB As New SolidBrush(MyC)
                     g.DrawString("STR= " & Round(ColorSTR, 3), MyFontSmall, MyB, XXC, XXZ)
+                    MyB.Dispose()
                 End If
             End If
 errderr:
@@ -326,9 +329,9 @@ errderr:
 
             W.Add(New WaleSupport)
             ' Copy is called on the previous last entry with the new entry as argument. An empty
-            ' list makes W(-1) raise an error, because this method has no handler. With 3 existing
+            ' list has no previous entry, so the copy is skipped. With 3 existing
             ' entries the new name is "Wale support 3".
-            W(nn - 1).Copy(W(nn))
+            If nn > 0 Then W(nn - 1).Copy(W(nn))
             W(nn).Name = "Wale support " & nn
 
         End Sub
