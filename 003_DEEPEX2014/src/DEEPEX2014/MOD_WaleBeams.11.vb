@@ -74,9 +74,9 @@ Partial Module MOD_WaleBeams
                     End If
                 End If
             Else
-                ' With Lv = 6 and radius 10, tempAngle = 3 / 62.83 = 0.0477.
-                Dim tempAngle As Double = Me.Lv * 0.5 / (2 * Math.PI * Rtemp) ' in radians
-                ' (1 − cos θ)·radius is the arc rise. For the numbers above dR ≈ 0.0114, and the
+                ' With Lv = 6 and radius 10, tempAngle = 3 / 10 = 0.3.
+                Dim tempAngle As Double = Me.Lv * 0.5 / Rtemp ' in radians
+                ' (1 − cos θ)·radius is the arc rise. For the numbers above dR ≈ 0.447, and the
                 ' moment is the axial force times that rise.
                 Dim dR As Double = (1 - Math.Cos(tempAngle)) * Rtemp
 
@@ -199,8 +199,8 @@ Partial Module MOD_WaleBeams
                 Beams_Check(i).CmX = 1.0
                 Beams_Check(i).CmY = 1.0
                 Beams(i).DES = "W" & i
-                Beams(i).Name = Beams(j).DES
-                Beams(i).Section = Beams(j).Name
+                Beams(i).Name = Beams(i).DES
+                Beams(i).Section = Beams(i).Name
                 Beams_Check(i).Ltotal = L
                 Beams_Check(i).Ly = Lv
                 Beams_Check(i).Lx = L
@@ -274,7 +274,7 @@ Partial Module MOD_WaleBeams
                 End If
             Next
             MySP.VultL(MyN) = Beams_Check(0).VcapXX * nBeams / FS_DL2
-            MySP.VultR(MyN) = Beams_Check(1).VcapYY * nBeams / FS_DL2
+            MySP.VultR(MyN) = Beams_Check(2).VcapXX * nBeams / FS_DL2
             MySP.StressCheck(MyN) = Beams_Check(n).StressCheck
             MySP.StressCheckSTR(MyN) = MySP.StressCheck(MyN)
 
@@ -371,8 +371,8 @@ Partial Module MOD_WaleBeams
                 Beams_Check(i).CmX = 1.0
                 Beams_Check(i).CmY = 1.0
                 Beams(i).DES = "W" & i
-                Beams(i).Name = Beams(j).DES
-                Beams(i).Section = Beams(j).Name
+                Beams(i).Name = Beams(i).DES
+                Beams(i).Section = Beams(i).Name
                 Beams_Check(i).Ltotal = L
                 Beams_Check(i).Ly = Lv
                 Beams_Check(i).Lx = L
@@ -439,7 +439,7 @@ Partial Module MOD_WaleBeams
                 End If
             Next
             MySP.VultL(MyN) = Beams_Check(0).VcapXX * nBeams / FS_DL2
-            MySP.VultR(MyN) = Beams_Check(1).VcapYY * nBeams / FS_DL2
+            MySP.VultR(MyN) = Beams_Check(2).VcapXX * nBeams / FS_DL2
             MySP.StressCheck(MyN) = Beams_Check(n).StressCheck
             MySP.StressCheckSTR(MyN) = MySP.StressCheck(MyN)
 
