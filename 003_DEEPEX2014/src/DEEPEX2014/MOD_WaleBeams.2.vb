@@ -139,10 +139,10 @@ Partial Module MOD_WaleBeams
                     C = GetTextToCharNew(e, nC, vbCr)
 
                     ReadFileLineAndResetN(e, nFILE, nC)
-                    e = e + CStr(MyW.LunbracedY) = GetTextToCharNew(e, nC, D)
-                    e = e + CStr(MyW.StressCheckmax) = GetTextToCharNew(e, nC, D)
-                    e = e + CStr(MyW.StressCheckMmax) = GetTextToCharNew(e, nC, D)
-                    e = e + CStr(MyW.StressCheckVmax) = GetTextToCharNew(e, nC, D)
+                    MyW.LunbracedY = GetTextToCharNew(e, nC, D)
+                    MyW.StressCheckmax = GetTextToCharNew(e, nC, D)
+                    MyW.StressCheckMmax = GetTextToCharNew(e, nC, D)
+                    MyW.StressCheckVmax = GetTextToCharNew(e, nC, vbCr)
 
 
             End Select
