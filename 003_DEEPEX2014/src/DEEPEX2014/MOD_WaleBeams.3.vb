@@ -118,6 +118,7 @@ Partial Module MOD_WaleBeams
                         DS.Supports(iSUP).WaleBeamIndexEnd = nbeams
                     Else
                         DS.WaleBeams(nbeams).Wallindex = DS.Supports(iSUP).WallIndex
+                        DS.Supports(iSUP).WaleBeamIndex = nbeams
                     End If
                     If DS.WaleBeams(nbeams).Wallindex = enumWall.LeftWALL Then
                         DS.WaleBeams(nbeams).x = DS.Staging(DS.WaleBeams(nbeams).Wallindex).MyWall.X
@@ -552,7 +553,9 @@ Partial Module MOD_WaleBeams
                         W2.MyULT(iSt) = W1.MyULT(iSt)
                         W2.MyALL(iSt) = W1.MyALL(iSt)
                         W2.VxULT(iSt) = W1.VxULT(iSt)
+                        W2.VxALL(iSt) = W1.VxALL(iSt)
                         W2.VyULT(iSt) = W1.VyULT(iSt)
+                        W2.VyALL(iSt) = W1.VyALL(iSt)
                         W2.PULT(iSt) = W1.PULT(iSt)
                         W2.PALL(iSt) = W1.PALL(iSt)
 
