@@ -49,6 +49,8 @@ Partial Module MOD_WaleBeams
                         StressCheck(i) = StressCheck(j)
                         StressCheckM(i) = StressCheckM(j)
                         StressCheckV(i) = StressCheckV(j)
+                        Vxx(i) = Vxx(j)
+                        Vyy(i) = Vyy(j)
                     Next i
                     Call ResetResults(UB - 1)
 
@@ -107,6 +109,8 @@ Partial Module MOD_WaleBeams
                         StressCheck(i) = StressCheck(j)
                         StressCheckM(i) = StressCheckM(j)
                         StressCheckV(i) = StressCheckV(j)
+                        Vxx(i) = Vxx(j)
+                        Vyy(i) = Vyy(j)
                     Next i
                 Catch ex As Exception
 
@@ -219,7 +223,7 @@ Partial Module MOD_WaleBeams
             FS_LL = tempUserCode.S(0).F_LP
             ' FS_DL is fixed at 1 and FS_LL is taken from F_LP of the stage's soil code.
             FS_DL = 1
-            Call CalculateWalebeamLoads(MyN, DS, WLS, FS_DL, FS_LL, MyScratch, P3)
+            Call CalculateWalebeamLoads(MyN, DS, WLS, FS_LL, FS_DL, MyScratch, P3)
 
         End Sub
         Public Sub CalculateWalebeamLoads(ByRef MyN As Integer,
