@@ -106,15 +106,15 @@ Partial Module MOD_WaleBeams
                     End If
                     StressCheck(i) = SC(ibig).StressCheck
                     StressCheckV(i) = Math.Max(SC(iGrav).StressCheckVX, SC(iLT).StressCheckVX)
-                    PULT(i) = SC(ibig).Pcap / FS_DL(i)
-                    MxULT(i) = SC(ibig).McapXbot / FS_DL(i)
+                    PULT(i) = SC(ibig).Pcap
+                    MxULT(i) = SC(ibig).McapXbot
                     MyULT(i) = SC(ibig).McapYbot / FS_DL(i)
 
                     Dim mx, my As Double
                     mx = 100
                     my = 100
                     If Not MxULT(i) = 0.0 Then mx = Math.Abs(Mxx(i) / MxULT(i))
-                    If Not MxULT(i) = 0.0 Then my = Myy(i) / MxULT(i)
+                    If Not MyULT(i) = 0.0 Then my = Math.Abs(Myy(i) / MyULT(i))
                     StressCheckM(i) = Math.Max(mx, my)
                     StressCheck(i) = Math.Max(StressCheck(i), StressCheckM(i))
 
@@ -801,8 +801,8 @@ Partial Module MOD_WaleBeams
                 If Math.Round(DS.Staging(Wallindex).MyWall.W(), 3) > Math.Round(DS.GetWallSection(Wallindex, P3).Beam.D * DS.ProjectInfo.ConvDX, 3) Then
                     Dim W As Double = (DS.Staging(Wallindex).MyWall.W() - DS.GetWallSection(Wallindex, P3).Beam.D * DS.ProjectInfo.ConvDX) / 2
                     If DS.Supports(Supportindex).Type <= 3 Or DS.Supports(Supportindex).Type = 6 Then
-                        x += W * Math.Cos(DS.Supports(Supportindex).Angle * Math.PI / 180) / Math.Abs((Math.Cos(DS.Supports(Supportindex).Angle * Math.PI / 180))) * Math.Cos(Me.Angle) / Math.Abs(Math.Cos(Me.Angle))
-                        tempXface += W * Math.Cos(DS.Supports(Supportindex).Angle * Math.PI / 180) / Math.Abs((Math.Cos(DS.Supports(Supportindex).Angle * Math.PI / 180))) * Math.Cos(Me.Angle) / Math.Abs(Math.Cos(Me.Angle))
+                        x += W * Math.Cos(DS.Supports(Supportindex).Angle * Math.PI / 180) / Math.Abs((Math.Cos(DS.Supports(Supportindex).Angle * Math.PI / 180))) * Math.Cos(Me.Angle * Math.PI / 180) / Math.Abs(Math.Cos(Me.Angle * Math.PI / 180))
+                        tempXface += W * Math.Cos(DS.Supports(Supportindex).Angle * Math.PI / 180) / Math.Abs((Math.Cos(DS.Supports(Supportindex).Angle * Math.PI / 180))) * Math.Cos(Me.Angle * Math.PI / 180) / Math.Abs(Math.Cos(Me.Angle * Math.PI / 180))
                     End If
                 End If
             End If
