@@ -155,9 +155,9 @@ Partial Module MOD_WaleBeams
             If DS.Staging(0).S(MyN).IsCalculated Then
                 If Show_MinMax And ShowStressCheckB Then
                     Dim Xstart As Integer, Ystart As Integer
-                    ' cosA holds Me.Angle at this point. When its cosine is not positive, the
-                    ' label is shifted left by its own measured width.
-                    If Math.Cos(cosA) > 0 Then
+                    ' When the cosine of the wale angle (degrees) is not positive, the label is
+                    ' shifted left by its own measured width.
+                    If Math.Cos(Me.Angle * Math.PI / 180) > 0 Then
                         Xstart = xx : Ystart = zz
                     Else
                         Xstart = xx - g.MeasureString("STR= " & Math.Round(STRtemp, 3), MyFontSmall, 150).Width
@@ -165,6 +165,7 @@ Partial Module MOD_WaleBeams
                     End If
                     myBrush = New SolidBrush(BackColor)
                     g.DrawString("STR= " & Math.Round(STRtemp, 3), MyFontSmall, myBrush, Xstart, Ystart)
+                    myBrush.Dispose()
                 End If
             End If
             Exit Sub
@@ -231,9 +232,9 @@ err_:
                         End If
                         Draw_SteelBeamSection(WLS.BM, cosA, g, SCLP, xx, zz, BackColor, BackColor, f, LL, IsTransparent, PenColor)
                     Else
-                        ' Any type other than 3 is set to 0. WLS is ByRef, so the caller's section
+                        ' Any type other than 0, 2 and 3 is set to 0. WLS is ByRef, so the caller's section
                         ' changes too.
-                        WLS.BM.Type = 0
+                        If WLS.BM.Type <> 0 And WLS.BM.Type <> 2 Then WLS.BM.Type = 0
                         For n = 0 To nB - 1
                             xx = Xo + (xbA(n) - MyG.Xmin) * SCL
                             zz = Zo + (MyG.Ymax - zbA(n)) * MyG.ScaleY
@@ -375,7 +376,7 @@ err_:
                         StressCheckMmax = Math.Max(StressCheckMmax, Me.StressCheckM(n))
                         StressCheckmax = Math.Max(StressCheckmax, Me.StressCheck(n))
 
-                        StressCheckmax = Math.Max(StressCheckMmax, Me.StressCheck(n))
+                        StressCheckmax = Math.Max(StressCheckmax, StressCheckMmax)
 
                         StressCheckVmax = Math.Max(StressCheckVmax, Me.StressCheckV(n))
                         Dim STRtemp As Double = Math.Max(Me.StressCheck(n), Me.StressCheckM(n))
