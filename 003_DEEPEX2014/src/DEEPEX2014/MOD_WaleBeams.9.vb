@@ -376,7 +376,7 @@ Partial Module MOD_WaleBeams
                             ' than a simple span. The same numbers give 76800/16 = 4800.
                             kVal = 384 * E * Ixx * CoefF / ((Me.L) ^ 4)
                             tempCalc = "* kVal= 384 * E * Ixx /  L^4 = 384 * "
-                            tempCalc = tempCalc & Math.Round(E, 1) & " * " & Math.Round(Ixx, MyI.RoundIX + 6) & " / " & Math.Round(L, 3) & "^4 = " & Math.Round(kVal, 8)
+                            tempCalc = tempCalc & Math.Round(E, 1) & " * " & Math.Round(Ixx, Math.Min(MyI.RoundIX + 6, 10)) & " / " & Math.Round(L, 3) & "^4 = " & Math.Round(kVal, 8)
 
                     End Select
 
