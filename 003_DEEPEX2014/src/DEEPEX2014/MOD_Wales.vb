@@ -588,7 +588,7 @@ Public Module MOD_Wales
 
             '# Remove the unused stages
             For I = Iused.GetUpperBound(0) To 0 Step -1
-                If Iused(I) < -1 Then Array_RemoveItem(Iused, I)
+                If Iused(I) < 0 Then Array_RemoveItem(Iused, I)
             Next I
         End If
 
