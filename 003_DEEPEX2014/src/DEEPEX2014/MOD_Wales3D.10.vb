@@ -389,7 +389,7 @@ Again:
                                                                     -MyWaler.RES(MyN).wi(I), -MyWaler.RES(MyN).wj(I + 1))
                         Exit For
 
-                    ElseIf MyWaler.l(I) > XnewB(J - 1) And MyWaler.l(I) * 1.0001 < XnewB(J) And MyWaler.l(I + 1) > XnewB(J) Then
+                    ElseIf MyWaler.l(I) >= XnewB(J - 1) And MyWaler.l(I) * 1.0001 < XnewB(J) And MyWaler.l(I + 1) > XnewB(J) Then
                         Dim Im = MyWaler.RES(MyN).wi(I) + (MyWaler.RES(MyN).wj(I + 1) - MyWaler.RES(MyN).wi(I)) * (XnewB(J) - MyWaler.l(I)) /
                         (MyWaler.l(I + 1) - MyWaler.l(I))
                         FEM.elementlist(J - 1).inputDistributedLoad(MyWaler.l(I) - XnewB(J - 1), XnewB(J) - XnewB(J - 1), -MyWaler.RES(MyN).wi(I), -Im)
@@ -400,7 +400,7 @@ Again:
             Next
 
             'Add Vertical Point-loads
-            For I = 0 To MyWaler.l.GetUpperBound(0) - 1
+            For I = 0 To MyWaler.l.GetUpperBound(0)
                 For J = 1 To XnewB.Count - 1
                     ' A point load sitting on a node shared by two elements goes only to the
                     ' earlier element, as its end position. Zero loads are skipped.
