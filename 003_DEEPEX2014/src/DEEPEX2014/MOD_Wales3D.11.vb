@@ -51,7 +51,7 @@ Partial Module MOD_Wales3D
             If WalerSectionType = 1 Then
                 MyPinJoints = HYDpinJointLocations()
             Else
-                MyPinJoints = MC_L
+                MyPinJoints = New List(Of Double)(MC_L)
             End If
 
             MyPinJoints_e = New List(Of Double)
@@ -74,6 +74,7 @@ Partial Module MOD_Wales3D
                     MyPinJoints.Add(MyPinJoints_e(Ipj))
                 Next
                 MyPinJoints_e.Sort()
+                MyPinJoints.Sort()
             End If
 
             If OptConsiderWalerExt = True Then
@@ -266,7 +267,7 @@ Partial Module MOD_Wales3D
 skipit:
             Next flag
 
-            For flag = 0 To MyWaler.l.GetUpperBound(0) - 1
+            For flag = 0 To MyWaler.l.GetUpperBound(0)
                 For I = 1 To LSH.Count - 1
                     ' A point load on a shared node goes to the earlier element, at its end. Zero
                     ' loads are skipped.
