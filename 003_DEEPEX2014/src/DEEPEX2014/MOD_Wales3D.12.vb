@@ -389,7 +389,7 @@ LoopAgain:
                 I1 = 0
                 ' With a free end, NumWalerElem is reset so that every distinct support gets a
                 ' reaction.
-                If startindex < 0 And endindex < 0 Then NumWalerElem = 0
+                If startindex < 0 Or endindex < 0 Then NumWalerElem = 0
                 If startindex >= 0 And endindex < 0 Then NumWalerElem = 0
                 For XX = 0 To AA - NumWalerElem
                     ' Stepping by two skips the midpoint nodes added above.
