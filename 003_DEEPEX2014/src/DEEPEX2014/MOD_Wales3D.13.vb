@@ -295,6 +295,7 @@ Partial Module MOD_Wales3D
                 ReDim listReduced_StrutIndex(il, mxCount)
                 ReDim listReduced_node_type(il, mxCount)
                 ReDim listReduced_PinIndex(il, mxCount)
+                Dim listReduced_Pos(il) As Double
 
                 For I = 0 To il
                     C = 0
@@ -305,6 +306,9 @@ Partial Module MOD_Wales3D
                             listReduced_StrutIndex(I, C) = List_StrutIndex(W)
                             listReduced_node_type(I, C) = List_node_type(W)
                             listReduced_PinIndex(I, C) = List_PinIndex(W)
+                            If C = 0 Then
+                                listReduced_Pos(I) = List_Pos(W)
+                            End If
 
                             C += 1
                         End If
@@ -317,6 +321,7 @@ Partial Module MOD_Wales3D
                 ReDim List_StrutIndex(il)
                 ReDim List_node_type(il)
                 ReDim List_PinIndex(il)
+                ReDim List_Pos(il)
                 For I = 0 To il
                     indexList(I) = indexListSuperpose(I)
                     ' Column 0 holds the first support found on the station. The others sharing
@@ -324,6 +329,7 @@ Partial Module MOD_Wales3D
                     List_StrutIndex(I) = listReduced_StrutIndex(I, 0)
                     List_node_type(I) = listReduced_node_type(I, 0)
                     List_PinIndex(I) = listReduced_PinIndex(I, 0)
+                    List_Pos(I) = listReduced_Pos(I)
                 Next
 
                 'reduced lenght to be used later
