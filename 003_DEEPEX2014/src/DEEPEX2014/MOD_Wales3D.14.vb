@@ -172,7 +172,7 @@ Partial Module MOD_Wales3D
             Next
 
             'Add point loads
-            For i = 0 To Me.MyWaler.l.GetUpperBound(0) - 1
+            For i = 0 To Me.MyWaler.l.GetUpperBound(0)
                 For j = 1 To LsSS.Count - 1
                     ' A point load exactly on a node goes to the element that ends there, because
                     ' the first match wins. Zero loads are skipped.
@@ -582,7 +582,7 @@ Partial Module MOD_Wales3D
             '2) CORRECT END BASED ON END FIXITY
             Dim dc As Double = FEMbot - M1(iFN)
 
-            For i = iFN To Math.Max(iST - 1, 0) Step -1
+            For i = iFN To iST Step -1
                 ' A linear correction with weight 1 at iFN and 0 at iST leaves M1(iFN) = FEMbot.
                 ' It requires l(iST) <> l(iFN).
                 M1(i) = M1(i) + dc * (MyWaler.l(iST) - MyWaler.l(i)) / (MyWaler.l(iST) - MyWaler.l(iFN))
