@@ -67,7 +67,7 @@ Partial Module MOD_Wales3D
                     jj = Math.Min(MyN, S3(I).IsActive.GetUpperBound(0)) ' in case the number of stages gets modified
                     ' With OptIgnoreActive every connected anchor is collected whatever the stage.
                     If Not OptIgnoreActive Then
-                        If Not S3(I).IsActive(MyN) Then Continue For
+                        If Not S3(I).IsActive(jj) Then Continue For
                     End If
                     If S3(I).UseWale1() And Not S3(I).ConnectToBracingLineStart Then
                         If S3(I).WS_Index1 = MyIndex Then ' it is connected to wale start
