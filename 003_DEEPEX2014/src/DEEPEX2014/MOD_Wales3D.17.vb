@@ -174,7 +174,6 @@ Partial Module MOD_Wales3D
                         Else
                             myDFN = Wconnected.MyWaler.RES(myLIi).VJ(i1)
                         End If
-                        myDFN = Wconnected.MyWaler.RES(myLIi).VJ(i1)
                         foundmatchEND = True
                     End If
                 End If
@@ -320,7 +319,7 @@ Partial Module MOD_Wales3D
                         V_other = W3(iOTH).MyWaler.RES(myLI).VI(i1)
                     End If
                     ' Math.Abs keeps the start load nonnegative whatever the sign of the shear.
-                    Faxial = Math.Abs(V_other * Math.Sin(myANG - myANGOTHER))
+                    Faxial = Math.Abs(V_other * Math.Cos(myANG - myANGOTHER))
                     ' The start load enters from point 0, raising the whole waler except PI(0).
                     Me.AddForceToAxialFromJnode(MyN, 0, Faxial)
                 End If
