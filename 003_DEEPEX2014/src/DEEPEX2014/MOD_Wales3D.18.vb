@@ -262,7 +262,7 @@ MRM:
             PerimIndex1R = Nothing
             PerimIndex2R = Nothing
             PositionAnchorArrays(P3.Anchors3D, MyIndexType, xIN, PerimIndex1R, PerimIndex2R, MyIndex, SegIndex, MyLength, True, NN, NV, WP, P3.WaleSegments, True)
-            If xIN Is Nothing Then Exit Sub
+            If xIN Is Nothing Then GoTo MEXT
             For an = 0 To xIN.GetUpperBound(0)
                 ipcnt = SegIndex(an)
                 MOD_Anchors3D.Delete_Anchor3D(P3.Anchors3D, ipcnt, True)
@@ -270,6 +270,7 @@ MRM:
                 ' deletion.
                 GoTo MRM
             Next
+MEXT:
             For Each ScrollWaler In WL3
                 If ScrollWaler.ExtendEndToWalerTag = Me.Tag Then
                     ScrollWaler.ExtendEndToWalerTag = "-1"
@@ -538,7 +539,7 @@ MDP:
                 Me.MyWaler.RES(MyN).MyXML(i).Add_SimpleText("Point at x= " & Math.Round(MyWaler.x(i), 3) & P3.GeneralInfo.UnitL)
                 Me.MyWaler.RES(MyN).MyXML(i).Add_SimpleText("Point at y= " & Math.Round(MyWaler.y(i), 3) & P3.GeneralInfo.UnitL)
                 Vel = Math.Max(Math.Abs(Me.MyWaler.RES(MyN).VI(i)), Math.Abs(Me.MyWaler.RES(MyN).VJ(i)))
-                Vel = Math.Max(Math.Abs(Me.MyWaler.RES(MyN).VYI(i)), Math.Abs(Me.MyWaler.RES(MyN).VJ(i)))
+                Vel = Math.Max(Vel, Math.Max(Math.Abs(Me.MyWaler.RES(MyN).VYI(i)), Math.Abs(Me.MyWaler.RES(MyN).VYJ(i))))
                 Me.MyWaler.RES(MyN).McapL(i) = CB.Mall_SteelBeam(WLS.BM, MOD_SteelCodes.SteelCodes(DS.MySteelCode), MyBC, Me.MyWaler.RES(MyN).PJ(i) * FactorBeam, DS.ProjectInfo.UnitSystem, Me.MyWaler.RES(MyN).MI(i) * FactorBeam, MyLt(i), False, WLS.SteelMatIndex, Me.MyWaler.RES(MyN).MyXML(i), Vel, DS.ProjectInfo, McapSP, Nothing)
                 Me.MyWaler.RES(MyN).McapL(i) *= nBeams
                 Me.MyWaler.RES(MyN).McapL(i) /= Fy2
