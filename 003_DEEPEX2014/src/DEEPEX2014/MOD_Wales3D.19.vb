@@ -67,6 +67,10 @@ Partial Module MOD_Wales3D
             Catch ex As Exception
 
             End Try
+            MyFont.Dispose()
+            MyBrush.Dispose()
+            MyBrushText.Dispose()
+            GP.Dispose()
             If ShowMyMinMax Then
                 PlotValuesLocalMaximaMin(g, W, MyG, SCLDraw, Xo, Yo, MyFillBrush, MyPen, Offset, VALI, VALJ, iR, MyUnit, OptTypeValSwitch)
             End If
@@ -388,7 +392,9 @@ Partial Module MOD_Wales3D
                         S(9, IZ) = Math.Round(W(I).TotalWeight(P3.NODES, P3.NODES_VAR, P3.WallPerimeters, P3.WaleSections, P3.Timber, P3.HydraulicWalers, P3.TimberWalerSections, P3.GeneralInfo, P3.WaleSegments) * P3.GeneralInfo.ConvWLtoF, P3.GeneralInfo.RoundF + 2)
                         ' The name is read from the list directly, unlike GetSectionDescription,
                         ' so no beam count or "RE" label appears here.
-                        If W(I).WalerSectionType <> 0 Then
+                        If W(I).WalerSectionType = 2 Then
+                            S(10, IZ) = P3.TimberWalerSections(W(I).WL_Index).Name
+                        ElseIf W(I).WalerSectionType <> 0 Then
                             S(10, IZ) = P3.HydraulicWalers(W(I).WL_Index).Name
                         Else
                             S(10, IZ) = P3.WaleSections(W(I).WL_Index).Name
@@ -437,9 +443,8 @@ Partial Module MOD_Wales3D
                 IX = 2 + I
                 S(0, IX) = W(I).Name
                 S(1, IX) = Math.Round(W(I).Z, 3)
-                ' The section name is always read from WaleSections, whatever WalerSectionType
-                ' says.
-                S(2, IX) = P3.WaleSections(W(I).WL_Index).Name
+                ' The section name is read from the list that WalerSectionType selects.
+                S(2, IX) = If(W(I).WalerSectionType = 1, P3.HydraulicWalers(W(I).WL_Index).Name, If(W(I).WalerSectionType = 2, P3.TimberWalerSections(W(I).WL_Index).Name, P3.WaleSections(W(I).WL_Index).Name))
                 S(3, IX) = P3.NODES(W(I).N1()).Name
                 S(4, IX) = P3.NODES(W(I).N2()).Name
                 S(5, IX) = P3.WallPerimeters(W(I).WP_Index).Name
@@ -472,7 +477,7 @@ Partial Module MOD_Wales3D
 Check_if_unique:
             For i = 0 To MaxI
                 IsUnique(i) = W(i).IsUnique(W, i)
-                If IsUnique(i) = False Then
+                If IsUnique(i) = False AndAlso W(i).WalerSectionType = 0 Then
                     ExlodeSameWalerList(i, W, WS)
                     GoTo Check_if_unique
                 End If
@@ -480,8 +485,7 @@ Check_if_unique:
         End Sub
 
         ''' <summary>
-        ''' True when no other segment in W uses the same WL_Index as Me. WalerSectionType is not
-        ''' compared here.
+        ''' True when no other segment in W of the same WalerSectionType uses the same WL_Index as Me.
         ''' </summary>
         Private Function IsUnique(ByRef W As List(Of WaleSegment), ByRef MyIndx As Integer) As Boolean
             IsUnique = True
@@ -489,7 +493,7 @@ Check_if_unique:
                 If i = MyIndx Then
                     'avoid checking same node
                 Else
-                    If W(i).WL_Index = Me.WL_Index Then
+                    If W(i).WL_Index = Me.WL_Index AndAlso W(i).WalerSectionType = Me.WalerSectionType Then
                         Return False
                     End If
                 End If
@@ -588,7 +592,7 @@ Check_if_unique:
                     ReDim UNI(j)
                     FoundMin = False
                     For K = 0 To j
-                        UNI(K) = IsUnique(W, LST(K))
+                        UNI(K) = W(LST(K)).IsUnique(W, LST(K))
                         If UNI(K) Then
                             FoundMin = True
                             MinIndex = LST(K)
@@ -604,10 +608,10 @@ Check_if_unique:
                     Else
                         ReturnSameWalerIndexes(W(LST(0)).WL_Index, W, LST2)
                         KK = LST2.GetUpperBound(0)
-                        ' Only the counts are compared. When as many segments share the section as
-                        ' lie at this elevation, they keep it. Otherwise the section is cloned, so
+                        ' When exactly the segments at this elevation share the section, they
+                        ' keep it. Otherwise the section is cloned, so
                         ' segments at other elevations keep the original.
-                        If KK = j Then
+                        If KK = j AndAlso LST2.SequenceEqual(LST) Then
                             For K = 0 To j
                                 W(LST(K)).WL_Index = W(LST(0)).WL_Index
                             Next
