@@ -193,7 +193,7 @@ Partial Module MOD_Wales3D
             If MyDrawResults(10) Then       ' Displacement DY
                 MyScale = DrawScale_Displacement(P3.WaleSegments, MyI, MyG, Hmax)
 
-                Call Draw_Waler_Displacements(g, 0, MyRES, MyG, MyScale, Xo, Yo, DrawResultsSettings(8).MyFillBrush, Yf, P3.GeneralInfo, MyW)
+                Call Draw_Waler_Displacements(g, 0, MyRES, MyG, MyScale, Xo, Yo, DrawResultsSettings(10).MyFillBrush, Yf, P3.GeneralInfo, MyW)
                 Call DrawAxisNoteVertical(g, Xo, Yo, 0, -Yf, MyG, "Displacement DY", Brushes.Black, MyFontLarge)
 
                 Yf = Yf + YfStep
@@ -359,7 +359,7 @@ Partial Module MOD_Wales3D
                             End If
 
                         Case 1
-                            ReturnWaleDescription = ReturnWaleDescription & WSEC.SL.Bf & WSEC.SL.H
+                            ReturnWaleDescription = ReturnWaleDescription & WSEC.SL.Bf & "x" & WSEC.SL.H
                             If optFull Then
                                 ReturnWaleDescription = ReturnWaleDescription & "/Fc= " & Math.Round(p3.Concrete(WSEC.ConcMatIndex).Fb, 3) & p3.GeneralInfo.UnitFy
                                 ReturnWaleDescription = ReturnWaleDescription & "/Fy= " & Math.Round(p3.RebarSteel(WSEC.RebarMatIndex).Fb, 3) & p3.GeneralInfo.UnitFy
@@ -478,7 +478,7 @@ Err_:
 
                         Select Case vv(i)
                             Case 0
-                                InR_F = A3(uu(i)).MySupport.FxST(MyN) * Math.Abs(Math.Cos(A3(uu(i)).angleZ * 180 / Math.PI))
+                                InR_F = A3(uu(i)).MySupport.FxST(MyN) * Math.Abs(Math.Cos(A3(uu(i)).angleZ * Math.PI / 180))
 
                             Case 1
 
