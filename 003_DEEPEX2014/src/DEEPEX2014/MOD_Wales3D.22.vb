@@ -171,7 +171,8 @@ L0:
             End If
             If Hins.IsOnlyJoint Then xEnd = xStart
 
-            idx = HYDsegIndexAtLength(H, Hins.Lhyd)
+            idx = HYDsegIndexAtLength(H, xStart)
+            If idx < 0 Then Exit Sub
 
             If Hins.IsOnlyJoint Then
                 If H(idx).Type = 0 Then
@@ -183,7 +184,7 @@ L0:
                     copyHYDwaleSeg(H(idx), segAfter)
                     segAfter.L1 = xStart
                     H.Insert(idx, segBefore)
-                    copyHYDwaleSeg(segAfter, H(idx))
+                    copyHYDwaleSeg(segAfter, H(idx + 1))
                 End If
             End If
         End Sub
@@ -227,6 +228,7 @@ L0:
                 If Not W.adjustHydraulics(L, W.HYDcomponents, P3.HydraulicWalers(W.WL_Index)) Then
                     W.AutoGenerateHYDwale(P3)
                     W.adjustPinOffsets(P3)
+                    L = Node_DistancePlan(P3.NODES(W.N1()), P3.NODES(W.N2())) - W.LpinOffsetStart - W.LpinOffsetEnd
                     W.adjustHydraulics(L, W.HYDcomponents, P3.HydraulicWalers(W.WL_Index))
                 End If
                 W.HYDsegs = W.generateHydWaleSegList(P3)
@@ -258,8 +260,8 @@ L0:
                 ' from this wale's own N1. HYDsegs must not be empty here.
                 Lcum = Node_DistancePlan(SE(0), HYDsegs(0).NN1)
                 For k = 0 To HYDcomponents.Count - 1
+                    Lcum += HYDcomponents(k).Length
                     If HYDcomponents(k).JointEnd_Free Or HYDcomponents(k).JointStart_Free Then
-                        Lcum += HYDcomponents(k).Length
                         Dim found As Boolean = False
                         For i = 0 To LJM.Count - 1
                             ' Values are compared after rounding to 7 decimals, so a location
