@@ -182,7 +182,7 @@ Partial Module MOD_Wales3D
                 LouterH = JD.Louter
                 Dim rPing As Double
                 ' rPing is used as a radius in pixels; each pin rectangle is 2 * rPing wide.
-                rPing = Distance_Q_D * JD.Dpin * MyI.ConvDX
+                rPing = Distance_Q_D * JD.Dpin * MyI.ConvDX / 2
 
                 ' iSide -1 draws the plate of the component before the joint and +1 the one after.
                 ' Along-axis offsets are multiplied by iSide so each plate extends toward its own
@@ -352,6 +352,7 @@ Partial Module MOD_Wales3D
                             surf.FillPath(brushS, gpTemp1)
                             surf.DrawPath(Pens.Black, gpTemp1)
                             surf.DrawPath(Pens.Black, gpTemp2)
+                            gpTemp2.Dispose()
 
                             ' Closing the figure only after drawing keeps the closing edge out of
                             ' the drawn outline, while the path kept for picking gets a closed
