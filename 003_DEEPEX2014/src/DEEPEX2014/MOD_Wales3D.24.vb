@@ -435,7 +435,7 @@ Partial Module MOD_Wales3D
             End If
             ' The offset applies to both ends, including bracing-line ends. For a line running
             ' along +X, sloping_angle = 0 and ang = -PI / 2, in radians as OffSetNodeRAD expects.
-            If OffsetFromWallType > 0 And OffsetFromWall > 0 Then
+            If OffsetFromWallType > 0 AndAlso OffsetFromWall > 0 AndAlso res.Count > 1 Then
                 Dim sloping_angle As Double = FindAnglefromX(res(0), res(1))
                 Dim ang As Double = sloping_angle - 0.5 * PI
                 Dim zero As Double = 0
