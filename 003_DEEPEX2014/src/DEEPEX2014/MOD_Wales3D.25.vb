@@ -158,7 +158,7 @@ Partial Module MOD_Wales3D
             End If
 
             'Offset for wall
-            If Me.OffsetFromWallType > 0 And Me.OffsetFromWall > 0 Then
+            If nodesOut.Count > 1 AndAlso Me.OffsetFromWallType > 0 And Me.OffsetFromWall > 0 Then
 
 
                 Dim S1ang As Double = Mod_Math.FindAnglefromX(nodesOut(0), nodesOut(1))
@@ -339,8 +339,10 @@ Partial Module MOD_Wales3D
             Dim WLOj As WaleSegment = ReturnFromTag(WLS, WLtagToMatch)
             If WLOj Is Nothing Then Return Nothing
             ' The target's nodes include its own extensions, joints and wall offset, so the
-            ' extension ends on the target's offset line.
-            Dim GetStartEndNodes As List(Of NODE) = WLOj.GetStartEndNodes(NN, NV, WP, WLS, True)
+            ' extension ends on the target's offset line. A target that extends back to this
+            ' waler is taken without its extensions, else the two would call each other endlessly.
+            Dim TargetExt As Boolean = WLOj.ExtendStartToWalerTag <> Me.Tag And WLOj.ExtendEndToWalerTag <> Me.Tag
+            Dim GetStartEndNodes As List(Of NODE) = WLOj.GetStartEndNodes(NN, NV, WP, WLS, TargetExt)
             If GetStartEndNodes Is Nothing Then Return Nothing
             If GetStartEndNodes.Count < 2 Then Return Nothing
 
@@ -716,7 +718,7 @@ Partial Module MOD_Wales3D
                     If i2.Count > 0 Then
                         For j As Integer = 0 To i2.Count - 1
                             ' This waler's own segment is not loaded onto itself.
-                            If i2(j) <> WS_Index Then
+                            If i <> WP_Index OrElse i2(j) <> WS_Index Then
                                 CalculateLineLoadDueToAdjWallSegment(MyN1, nodeEND1, WP, WP(i).SEGS(i2(j)), NN, NV, Istart1, Iend2)
                             End If
                         Next
