@@ -65,7 +65,7 @@ Partial Module MOD_Wales3D
             If Me.EndWalerIndex = -3 And LPLOADS.Count > 0 Then
                 Dim Qend As Double = 0
                 Dim iend As Integer
-                iend = LP.Count - 1
+                iend = Math.Min(LP.Count, LPLOADS.Count) - 1
                 Qend = Me.CalculateLineLoadDueToAdjWallSegmentsPointLoad(MyN, N2, WP, NN, NV, iend)
                 LPLOADS(iend) += Qend
             End If
@@ -194,7 +194,7 @@ Partial Module MOD_Wales3D
                             ' The segment itself is skipped so its own load is not added again.
                             ' Contributions from every active perimeter that connects to the node
                             ' are summed.
-                            If iWS_CONNECTED <> Me.WS_Index Then
+                            If iWP <> Me.WP_Index Or iWS_CONNECTED <> Me.WS_Index Then
                                 Q = Me.CalculateLineLoadDueToAdjWallSeg(N1, WP, WP(iWP).SEGS(iWS_CONNECTED), NN, NV, i1)
                                 QEND += Q
                             End If
