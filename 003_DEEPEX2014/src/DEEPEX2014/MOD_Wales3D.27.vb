@@ -561,20 +561,22 @@ Partial Module MOD_Wales3D
 
             'add load in the corresponding nodes
             If Is1 <> IS2 Then
+                Dim iLo As Integer = Math.Min(Is1, IS2)
+                Dim iHi As Integer = Math.Max(Is1, IS2)
 
-                ' Station Is1 gets only its wj, station IS2 only its wi, and stations in between
-                ' get both, so myLD acts as a uniform load from Is1 to IS2. For example, with Is1
+                ' Station iLo gets only its wj, station iHi only its wi, and stations in between
+                ' get both, so myLD acts as a uniform load from iLo to iHi. For example, with Is1
                 ' = 2 and IS2 = 5, wj(2), wi(3), wj(3), wi(4), wj(4) and wi(5) each rise by myLD.
-                MyWaler.RES(MyN).wj(Is1) += myLD
+                MyWaler.RES(MyN).wj(iLo) += myLD
 
                 'add value along the way
-                For i As Integer = Is1 + 1 To IS2 - 1
+                For i As Integer = iLo + 1 To iHi - 1
                     MyWaler.RES(MyN).wi(i) += myLD
                     MyWaler.RES(MyN).wj(i) += myLD
                 Next
 
                 'add value
-                MyWaler.RES(MyN).wi(IS2) += myLD
+                MyWaler.RES(MyN).wi(iHi) += myLD
 
                 'add point loads for the piles if the ncond exist
                 PlacePilePointLoadsWithinLimits(MyN, P3, DistS1, Is1, IS2, wseg)
@@ -960,12 +962,12 @@ Partial Module MOD_Wales3D
 
                         'By default we must also amplify the forces at the members to the internal
                         'waler forces according to the parametric findndings. THIS WAS ADDED 39-05-2017
-                        VI_RED(i1) = ff
-                        VI_RED(i1) = ff
+                        VI_RED(k) = ff
+                        MJ_RED(k) = ff
                     Next
                     MyWaler.RES(MyN).MI(i2) *= Red2
 
-                    VI_RED(i1) = Red2
+                    VI_RED(i2) = Red2
 
                 End If
 
