@@ -436,9 +436,7 @@ Partial Module MOD_Wales3D
         ''' </summary>
         Public Shared Function GetElevationFromDtmAtPoint(ByVal pX As Double, ByVal pY As Double, ByRef dtm As sDtm, ByRef isPointInsideSurface As Boolean) As Double
             Dim temppoint As New sDtmVertexL With {.x = pX, .y = pY}
-            dtm.FindTriangleContainingPointInRange(temppoint, True, dtm.VertexSearchRange)
-
-            Dim found As List(Of calnotoCad.sDtmTriangleL)
+            Dim found As List(Of sDtmTriangleL) = dtm.FindTriangleContainingPointInRange(temppoint, True, dtm.VertexSearchRange)
             If found.Count > 0 Then
                 Dim z As Double = dtm.InterpolatePointElevationInTriangle(pX, pY, found(0).id)
                 isPointInsideSurface = True
