@@ -512,14 +512,24 @@ Partial Module MOD_Wales3D
                                         Dim W_EW As Double = EWObj.Return_MyPlanWidthNoCapEffect(WSG, P3.HydraulicWalers, EWObj.WL_Index, P3)
                                         Dim W_E As Double = Return_MyPlanWidthNoCapEffect(WSG, P3.HydraulicWalers, EWObj.WL_Index, P3)
 
-                                        ' At the end, WallCapWidth is always read through the
-                                        ' design section. If this lookup throws, the value from
-                                        ' the start lookup, or 0, is used.
+                                        ' At the end, WallCapWidth is read from the end wale's
+                                        ' wall in the same way as at the start. If this lookup
+                                        ' throws, the value from the start lookup, or 0, is used.
                                         Try
-                                            Dim DesignSectionIndex As Integer = P3.WallPerimeters(EWObj.WP_Index).SEGS(EWObj.WS_Index).DSindex
-                                            Dim WallIndex As Integer = P3.WallPerimeters(EWObj.WP_Index).SEGS(EWObj.WS_Index).WallIndex
+                                            If P3.WallPerimeters(EWObj.WP_Index).SEGS(EWObj.WS_Index).DoNotLinkToDesignSection Then
+                                                Dim WCap As Wall = P3.WallSections(P3.WallPerimeters(EWObj.WP_Index).SEGS(EWObj.WS_Index).WallSectionIndex)
 
-                                            WallCapWidth = P3.DesignSections(DesignSectionIndex).Staging(WallIndex).MyWall.W
+                                                WallCapWidth = WCap.W
+
+                                                If WCap.WallTypeClassIndex = 29 Then
+                                                    WallCapWidth = WCap.Diaphragm(0).Tf * MyI.ConvDX
+                                                End If
+                                            Else
+                                                Dim DesignSectionIndex As Integer = P3.WallPerimeters(EWObj.WP_Index).SEGS(EWObj.WS_Index).DSindex
+                                                Dim WallIndex As Integer = P3.WallPerimeters(EWObj.WP_Index).SEGS(EWObj.WS_Index).WallIndex
+
+                                                WallCapWidth = P3.DesignSections(DesignSectionIndex).Staging(WallIndex).MyWall.W
+                                            End If
                                         Catch ex As Exception
 
                                         End Try
