@@ -69,6 +69,8 @@ Partial Module MOD_Wales3D
 
 
                             DetectPath.GRP.AddPath(hwandPath, True)
+                            MyBrush2.Dispose()
+                            hwandPath.Dispose()
                         Next
 
                         'draw joints needs to be done for the item with the most influence on the joints 
@@ -512,12 +514,20 @@ Partial Module MOD_Wales3D
                                         Dim myWidthWaler As Double = EndWaler.Return_MyPlanWidthNoCapEffect(WSG, P3.HydraulicWalers, EndWaler.WL_Index, P3)
                                         Dim myWidthMainWaler As Double = Me.Return_MyPlanWidthNoCapEffect(WSG, P3.HydraulicWalers, EndWaler.WL_Index, P3)
                                         Try
-                                            Dim DS = P3.WallPerimeters(EndWaler.WP_Index).SEGS(EndWaler.WS_Index).DSindex
-                                            Dim W1 = P3.WallPerimeters(EndWaler.WP_Index).SEGS(EndWaler.WS_Index).WallIndex
-                                            ' This lookup only uses the design-section route. If
-                                            ' it throws, WallOffset keeps the value set on the
-                                            ' start side, or 0.
-                                            WallOffset = P3.DesignSections(DS).Staging(W1).MyWall.W
+                                            ' This lookup follows the same routes as the start
+                                            ' side. If it throws, WallOffset keeps the value set
+                                            ' on the start side, or 0.
+                                            If P3.WallPerimeters(EndWaler.WP_Index).SEGS(EndWaler.WS_Index).DoNotLinkToDesignSection Then
+                                                Dim myWall As Wall = P3.WallSections(P3.WallPerimeters(EndWaler.WP_Index).SEGS(EndWaler.WS_Index).WallSectionIndex)
+                                                WallOffset = myWall.W
+                                                If myWall.WallTypeClassIndex = 29 Then 'timber
+                                                    WallOffset = myWall.Diaphragm(0).Tf * MyI.ConvDX
+                                                End If
+                                            Else
+                                                Dim DS = P3.WallPerimeters(EndWaler.WP_Index).SEGS(EndWaler.WS_Index).DSindex
+                                                Dim W1 = P3.WallPerimeters(EndWaler.WP_Index).SEGS(EndWaler.WS_Index).WallIndex
+                                                WallOffset = P3.DesignSections(DS).Staging(W1).MyWall.W
+                                            End If
 
 
                                         Catch ex As Exception
@@ -636,13 +646,15 @@ Partial Module MOD_Wales3D
                     If OptShowName Then
                         Dim Angle_MyWaler As Double = FindAnglefromX(NN1, NN2)
 
-                        Dim xc3 As Integer = (NN1.X + NN2.X) / 2
-                        Dim yc3 As Integer = (NN1.Y + NN2.Y) / 2
+                        Dim xm3 As Double = (NN1.X + NN2.X) / 2
+                        Dim ym3 As Double = (NN1.Y + NN2.Y) / 2
+                        Dim xc3 As Integer
+                        Dim yc3 As Integer
                         Dim sct_len = Node_DistancePlan(NN1, NN2) * MyG.ScaleX
-                        xc3 = CInt(Xo + (xc3 - MyG.Xmin) * MyG.ScaleX)
+                        xc3 = CInt(Xo + (xm3 - MyG.Xmin) * MyG.ScaleX)
                         ' Y is measured down from Ymax, and both axes use ScaleX so the plan keeps
                         ' its proportions.
-                        yc3 = CInt(Yo + (MyG.Ymax - yc3) * MyG.ScaleX)
+                        yc3 = CInt(Yo + (MyG.Ymax - ym3) * MyG.ScaleX)
 
                         Dim myAngle4 As Double = Angle_MyWaler - Math.PI
                         Dim mystring As String = Me.Name
