@@ -39,7 +39,7 @@ Partial Module MOD_Wales3D
                 ' Each joint starts MC_L(i) along the segment from NN1 and extends by Offset1 *
                 ' MyWidth.
                 SX = NN1.X + MC_L(i) * (Math.Cos(SegAngle))
-                EX = NN1.X + MC_L(i) * (Math.Cos(SegAngle)) + (Offset1 * MyWidth) * (Math.Sin(SegAngle))
+                EX = NN1.X + MC_L(i) * (Math.Cos(SegAngle)) - (Offset1 * MyWidth) * (Math.Sin(SegAngle))
                 SY = NN1.Y + MC_L(i) * (Math.Sin(SegAngle))
                 EY = NN1.Y + MC_L(i) * (Math.Sin(SegAngle)) + (Offset1 * MyWidth) * (Math.Cos(SegAngle))
 
@@ -53,6 +53,7 @@ Partial Module MOD_Wales3D
                 g.DrawLine(MyPen, X1, Y1, X2, Y2)
 
             Next
+            MyPen.Dispose()
         End Sub
 
 
@@ -69,9 +70,9 @@ Partial Module MOD_Wales3D
             Dim width As Double
 
             Try
-                ID = WP(WP_Index).DS_Index
                 ISP = SP_Index
                 IWL = WL_Index
+                ID = WP(WP_Index).DS_Index
                 ' Only type 0 supports with Auto_Angle change Az. It becomes 90 minus the support
                 ' angle, so 30 gives 60. A failed lookup leaves Az = 90 and Zaz False.
                 If DS(ID).Supports(ISP).Type = 0 Then
@@ -156,9 +157,9 @@ Partial Module MOD_Wales3D
             ' AzHeader is an output and defaults to 90 whenever no auto angle applies.
             AzHeader = 90
             Try
-                ID = WP(WP_Index).DS_Index
                 ISP = SP_Index
                 IWL = WL_Index
+                ID = WP(WP_Index).DS_Index
                 If DS(ID).Supports(ISP).Type = 0 Then
                     If WS(IWL).Auto_Angle Then
                         Az = DS(ID).Supports(ISP).Angle
@@ -445,6 +446,7 @@ L0:         Return Distance
             End If
 
             DrawStressGradient(g, MyN, MyWaler, WSEC, Xo, Yo, NN1, NN2, MyG, TYP, HWSEC, I1, P3)
+            SLD.Dispose()
 
         End Sub
 
@@ -494,6 +496,8 @@ L0:         Return Distance
                 Y02 = Y12
 
             Next
+            SLD.Dispose()
+            Path1.Dispose()
             If Show_MinMax Then
 
                 Dim IC As Integer = -1
