@@ -317,7 +317,6 @@ Partial Module MOD_Wales3D
         Public Sub AnalyzeWalerAllStages(ByRef DS() As DesignSection, ByRef MyIndex As Integer, ByRef P3 As Project3D_Deep)
 
             Try
-                ResetResults()
                 Dim ConsiderWalerExt As Boolean = False
                 If ExtendWalerEndType > 0 Or ExtendWalerStartType > 0 Then ConsiderWalerExt = True
                 ' Either end extension turns extensions on, but connecting to a bracing line
@@ -327,6 +326,7 @@ Partial Module MOD_Wales3D
                 ' Order matters. The uniform mesh is built first, then support nodes are inserted,
                 ' then wall-item nodes. Each insertion relies on L rising along the node arrays.
                 ResetNodes(P3.NODES, P3.NODES_VAR, P3.WallPerimeters, P3.GeneralInfo, P3.WaleSegments, ConsiderWalerExt)
+                ResetResults()
                 PassCoordinatesToPoints(P3.NODES, P3.NODES_VAR, P3.WallPerimeters, P3.WaleSegments, ConsiderWalerExt)
 
                 RefineCoordinatesForSupports(P3.Struts3D, P3.Anchors3D, MyIndex, P3.NODES, P3.NODES_VAR, P3.WallPerimeters, P3.HydraulicWalers, P3.WaleSegments, ConsiderWalerExt, P3)
@@ -360,11 +360,11 @@ Partial Module MOD_Wales3D
         ''' sequences must be kept in step.
         ''' </summary>
         Public Sub ResetForFEM(ByRef P3 As Project3D_Deep, ByRef MyIndex As Integer)
-            ResetResults()
             Dim ConsiderWalerExt As Boolean = False
             If ExtendWalerEndType > 0 Or ExtendWalerStartType > 0 Then ConsiderWalerExt = True
             If ConnectToBracingLine Then ConsiderWalerExt = False
             ResetNodes(P3.NODES, P3.NODES_VAR, P3.WallPerimeters, P3.GeneralInfo, P3.WaleSegments, ConsiderWalerExt)
+            ResetResults()
             PassCoordinatesToPoints(P3.NODES, P3.NODES_VAR, P3.WallPerimeters, P3.WaleSegments, ConsiderWalerExt)
             RefineCoordinatesForSupports(P3.Struts3D, P3.Anchors3D, MyIndex, P3.NODES, P3.NODES_VAR, P3.WallPerimeters, P3.HydraulicWalers, P3.WaleSegments, ConsiderWalerExt, P3)
             RefineCoordinatesSingleWallItems(P3.WallPerimeters, P3, ConsiderWalerExt)
