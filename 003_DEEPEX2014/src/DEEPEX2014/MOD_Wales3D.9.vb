@@ -149,7 +149,7 @@ Partial Module MOD_Wales3D
                 iWSendExt = iWSend
             Else
                 iWSstartExt = GetStartWalerIndex(P3.WaleSegments, True) 'index conmsiderong waler extension at rthis z plane walers
-                iWSendExt = GetStartWalerIndex(P3.WaleSegments, True)
+                iWSendExt = GetEndWalerIndex(P3.WaleSegments, True)
                 ' With extensions, -3 is set only when the extended index equals the waler's own
                 ' index.
                 If iWSstartExt = iWSstart Then If Me.StartConnectionIsLoadedFromPreviousWaler Then iWSstart = -3
@@ -291,13 +291,13 @@ Partial Module MOD_Wales3D
                 ' A list of one is this section alone, so there is nothing to compare.
                 If LinkedList.Count > 1 Then
                     'we have to pick the design section for each stage seperately
-                    Try
-                        MyOut = Math.Abs(MyOut)
-                        For Each i As Integer In LinkedList
+                    MyOut = Math.Abs(MyOut)
+                    For Each i As Integer In LinkedList
+                        Try
                             MyOut = Math.Max(MyOut, Math.Abs(DS(i).Supports(LoadPosition).Fx(iT)))
-                        Next
-                    Catch ex As Exception
-                    End Try
+                        Catch ex As Exception
+                        End Try
+                    Next
                 End If
             End If
             Try
