@@ -71,7 +71,7 @@ Namespace DEEPEX2014
                                         MyVAL = Math.Max(Math.Abs(W(I).VmaxST(Ji)) / MyS, MyVAL)
 
                                         If Show_Envelopes Then
-                                            MyVAL = Math.Max(MyVAL, W(I).MmaxP / MyS)
+                                            MyVAL = Math.Max(MyVAL, W(I).VmaxP / MyS)
                                             MyVAL = Math.Max(MyVAL, Math.Abs(W(I).VmaxN) / MyS)
                                         End If
 
@@ -553,7 +553,7 @@ Namespace DEEPEX2014
                         ' shares unchanged.
                         D1 = WSEC(WEL(ja).WallProperty(MyN)).S / MyW.S
                         ' Any exception, such as II + NS running past the last base node, is
-                        ' swallowed, and the element keeps only the entries written before it.
+                        ' passed on to the caller, so the base results below are not rescaled.
                         Try
 
                             If OptionAdjustMoments Then
@@ -580,7 +580,7 @@ Namespace DEEPEX2014
 
 
                         Catch ex As Exception
-
+                            Throw
                         End Try
                     End If
                 Next
