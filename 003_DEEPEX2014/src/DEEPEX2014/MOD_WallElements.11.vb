@@ -246,7 +246,7 @@ Ending:
                         HasFS_Buckling_Hoop(MyN) = True
                         If sigma_y_effe > 0 Then
                             HoopSigmaMAX(MyN) = CONVsigma * HoopMax(MyN) / sigma_y_effe
-                            HoopSigmaMIN(MyN) = CONVsigma * SHA / sigma_y_effe
+                            HoopSigmaMIN(MyN) = CONVsigma * HoopMin(MyN) / sigma_y_effe
                         End If
                     Else
                         FS_HoopBuck(MyN) = 100
@@ -267,7 +267,7 @@ Ending:
             Dim iWST As Integer = Min(iSEC, WallSections.GetUpperBound(0))
             Dim i As Integer
             For i = 0 To WallProperty.GetUpperBound(0)
-                WallProperty(i) = iSEC
+                WallProperty(i) = iWST
             Next
         End Sub
         Public Function DeterminePositionIndex(ByRef x1 As Double, ByRef DS As DesignSection, ByRef Windex As Integer) As Integer
