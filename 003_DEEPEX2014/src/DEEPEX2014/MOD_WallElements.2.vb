@@ -319,7 +319,7 @@ Partial Module MOD_WallElements
          WallElementTopCurrentStage = -1.0E+10
          FoundBoolean = False
 
-         If ST.S(MyN).AnyWallIsActive Then
+         If ST.S(MyN).BaseWallIsActive Then
             WallElementTopCurrentStage = ST.MyWall.Top
          End If
 
@@ -410,7 +410,7 @@ Partial Module MOD_WallElements
             End If
 
             '-no need to go below the end of the TOP spring of ELwallTop, though one further would not hurt
-            If MyW.RES.EL(J) < Winst.Top Then
+            If MyW.RES.EL(J) < ELwallTop Then
                Exit For
             End If
          Next J
