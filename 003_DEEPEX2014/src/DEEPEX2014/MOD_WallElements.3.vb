@@ -331,7 +331,7 @@ STAGE_SKIPPED:
                     End If
                     If Double.IsNaN(VmaxJ) Then
                         VmaxJ = 0
-                        MyW.VI(i, iST) = 0
+                        MyW.VJ(i, iST) = 0
                     End If
                     VultL1 = MyW.VultL(i, iST)
                     VultR1 = MyW.VultR(i, iST)
@@ -392,10 +392,10 @@ STAGE_SKIPPED:
                 MyW.iST_STRmaxV = iSTV2
                 MyW.i_STRmaxV = iV2
             End If
-            If csv1 = 0 Then
+            If bV = 0 Then
                 VcapR1 = VultR1
             End If
-            If csv = 0 Then
+            If aV = 0 Then
                 VcapL1 = VultL1
             End If
             MyW.VcapCritL = VcapL1
