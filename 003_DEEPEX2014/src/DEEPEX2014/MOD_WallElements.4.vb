@@ -34,6 +34,7 @@ Partial Module MOD_WallElements
             Dim MyPen As New Pen(Color.Black)
 
             If IsActive(MyN) = False Then
+                MyPen.Dispose()
                 MyPen = New Pen(Color.DarkGray, 1)
                 MyPen.DashStyle = Drawing2D.DashStyle.Dash
             End If
@@ -121,6 +122,10 @@ Partial Module MOD_WallElements
                     Else
                         g.DrawPath(MyPen, GP)
                     End If
+                    GP.Dispose()
+                    MyPen.Dispose()
+                    MyBrush0.Dispose()
+                    myBrush1.Dispose()
                     Exit Sub
                 End If
 
@@ -340,11 +345,11 @@ Partial Module MOD_WallElements
                                                 End If
                                             End If
                                         Else
-                                            ' Exit For leaves the section loop, so no later
-                                            ' section gets bars either.
-                                            If MyWW(W).Diaphragm(jS).Sv <= 0 Then Exit For
+                                            ' A spiral with no spacing, or thinner than half a
+                                            ' pixel, is not drawn for this section.
+                                            If MyWW(W).Diaphragm(jS).Sv > 0 Then
                                             tmp = MyWW(W).Diaphragm(jS).Rv.D * ScaleY / ConvU
-                                            If tmp < 0.5 Then Exit For
+                                            If tmp >= 0.5 Then
                                             Xa = X + dXPile + (MyWW(W).Diaphragm(jS).RStop(0).C - MyWW(W).Diaphragm(jS).RStop(0).R.D) / ConvU
                                             Xb = X + dXPile + MyWW(W).W - (MyWW(W).Diaphragm(jS).RSbot(0).C - MyWW(W).Diaphragm(jS).RSbot(0).R.D) / ConvU
                                             X0 = CInt(Xo + (Xa - MyG.Xmin) * ScaleX)
@@ -360,6 +365,8 @@ Partial Module MOD_WallElements
                                                 g.DrawLine(MyPen, X0, Y1, X1, Y2)
                                                 g.DrawLine(MyPen, X1, Y2, X0, Y3)
                                             Next
+                                            End If
+                                            End If
                                         End If
                                     End If
                                     MyPen.Color = Color.FromArgb(MyPen.Color.A, MyPen.Color.R, MyPen.Color.G, MyPen.Color.B)
@@ -487,6 +494,9 @@ Partial Module MOD_WallElements
                     End Select
                 End If
             End If
+            MyPen.Dispose()
+            MyBrush0.Dispose()
+            myBrush1.Dispose()
         End Sub
 
     End Class
