@@ -76,7 +76,7 @@ Partial Public Class WallElement
                     For i = 1 To MI.GetUpperBound(0)
                         HH = Yo + (MyG.Ymax - EL(i)) * ScaleY
                         ' Bars are at least 3 px tall so that very short segments stay visible.
-                        DI = Max(yD - HH, 3)
+                        DI = Max(HH - yD, 3)
                         Dim ratio As Double
                         ' Double division by a zero capacity gives Infinity or NaN rather than an
                         ' exception. Only failures such as a missing or short capacity array fall
@@ -116,7 +116,11 @@ Partial Public Class WallElement
                 DXW = (WL * ScaleX) : DI = ((L * ScaleY))
                 ' Capacity blocks are at least 5 px wide.
                 DXW = Max(5, DXW)
-                If Not Show_CapacityM Then Exit Sub  ' do not draw Capacities for moments
+                pathG.Dispose()
+                If Not Show_CapacityM Then
+                    grP.Dispose() : brRG.Dispose() : azure.Dispose() : brBLu.Dispose()
+                    Exit Sub  ' do not draw Capacities for moments
+                End If
                 If Show_MinMax Then
                     minVL = 1000000000  ' reset the values
                     MinVR = 1000000000
@@ -194,6 +198,7 @@ Partial Public Class WallElement
 
         End Select
 
+        grP.Dispose() : brRG.Dispose() : azure.Dispose() : brBLu.Dispose()
 
     End Sub
     Public Sub Draw_MomentEnvelope(ByRef g As Graphics, ByVal MyN As Integer, ByRef MyWW As WallElement, ByVal MyG As MODgraphs.GraphSetting, ByVal SCLDraw As Double, ByVal Xo As Double, ByVal Yo As Double, ByVal doFILL As Boolean, ByRef MyGS As MODgraphs.GraphSetting, ByRef MyFont As System.Drawing.Font, ByRef WSEC() As MOD_Walls.Wall, ByRef MyI As MODprojectInfo.ProjectInformation)
@@ -294,13 +299,13 @@ Partial Public Class WallElement
             YPo = Yo + (MyG.Ymax - MyWW.EL(MyWW.iMaxN)) * ScaleY
             ' The label is shifted left by its measured width so that its text ends at the
             ' computed x.
-            XPo = XD + (MyWW.MmaxN / tXX * SCLDraw) - textsize.Width
+            XPo = XD - (MyWW.MmaxN / tXX * SCLDraw) - textsize.Width
             g.DrawString(MyStr, MyFont, brRG, XPo, YPo)
 
             MyStr = Math.Round(MyWW.MmaxP / tXX, 2)
             MyStr = MyStr & MyI.UnitM & "/" & MyI.UnitL
             YPo = Yo + (MyG.Ymax - MyWW.EL(MyWW.iMaxP)) * ScaleY
-            XPo = XD + (MyWW.MmaxP / tXX * SCLDraw) + 5
+            XPo = XD - (MyWW.MmaxP / tXX * SCLDraw) + 5
             g.DrawString(MyStr, MyFont, brRG, XPo, YPo)
 
 #End Region
@@ -309,6 +314,8 @@ Partial Public Class WallElement
 
         End Try
 
+        grLine.Dispose() : grBlack.Dispose() : azure.Dispose() : GreenFill.Dispose() : brRG.Dispose()
+        PathRight.Dispose() : PathLeft.Dispose()
 
     End Sub
     Public Sub Draw_MomentEnvelopeGlobal(ByRef g As Graphics, ByVal MyN As Integer, ByRef MyWW As WallElement, ByVal MyG As MODgraphs.GraphSetting, ByVal SCLDraw As Double, ByVal Xo As Double, ByVal Yo As Double, ByVal doFILL As Boolean, ByRef MyGS As MODgraphs.GraphSetting, ByRef MyFont As System.Drawing.Font, ByRef WSEC() As MOD_Walls.Wall, ByRef MyI As MODprojectInfo.ProjectInformation)
