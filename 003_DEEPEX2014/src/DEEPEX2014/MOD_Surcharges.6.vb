@@ -286,7 +286,7 @@ L0:     'IF NOT A =SURFACE>>HAS TO BE INTEGRATED ON THE WALL STAGE SURFACE==> IN
                 Q1 = S1.Qz(0, MyN) * LF + (xINT1 - S1.x(0)) * slope
                 '2] FIRST SECTRION ALONG THE X DIREZIONE ACCORDINGLY TO THE dunit tan(theta)
                 i1 = iStart - 1
-                yINT2 = ySur(i1) - TANTHETA * (x - S1.x(i1))
+                yINT2 = ySur(i1) - TANTHETA * (x - xSur(i1))
                 Q2 = S1.Qz(0, MyN) * LF + (xSur(i1) - S1.x(0)) * slope
                 iINT1 = Find_iAtEL(EL, yINT2)
                 If iINT1 >= 0 And iINT1 < iINT2 Then
