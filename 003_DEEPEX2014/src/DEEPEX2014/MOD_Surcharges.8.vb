@@ -434,6 +434,11 @@ Partial Module MOD_Surcharges
             DetectPathPlan.GRP = New Drawing2D.GraphicsPath
             DetectPathPlan.GRP.AddPath(MyGP, False)
             DetectPathPlan.GRP.CloseFigure()
+            PenSur.Dispose()
+            f.Dispose()
+            c.Dispose()
+            CType(mybrush, IDisposable).Dispose()
+            MyGP.Dispose()
         End Sub
 
         ''' <summary>
@@ -480,6 +485,11 @@ Partial Module MOD_Surcharges
                 lblText = Me.Name & " q=" & Math.Round(Me.qZ(iSt), 2) & " " & MyI.UnitS
                 g.DrawString(lblText, f, c, MyXsc(0) - 20, MyYsc(0))
             End If
+            PenSur.Dispose()
+            f.Dispose()
+            c.Dispose()
+            CType(mybrush, IDisposable).Dispose()
+            MyGP.Dispose()
         End Sub
         Public Sub DrawPlan(ByRef g As Graphics, ByRef MyN As Integer, ByRef MyG As GraphSetting, ByRef MyXo As Integer, ByRef MyYo As Integer, ByRef MyI As ProjectInformation, ByRef REG As Region, ByRef MyColorUser As Color, Optional DrawLinePaths As Boolean = True)
             Dim PenSur As New Pen(Color.Orange)
@@ -528,6 +538,11 @@ Partial Module MOD_Surcharges
             If DetectPathPlan Is Nothing Then DetectPathPlan = New DetectionPath
             DetectPathPlan.GRP = New Drawing2D.GraphicsPath
             DetectPathPlan.GRP.AddPath(MyGP, False)
+            PenSur.Dispose()
+            f.Dispose()
+            c.Dispose()
+            CType(mybrush, IDisposable).Dispose()
+            MyGP.Dispose()
         End Sub
     End Class
 End Module
