@@ -1534,6 +1534,7 @@ Public Module MOD_Surfaces3D
                 End If
             Next
 
+            If n3FIN IsNot Nothing Then DISTFINAL = D
             Return n3FIN
         End Function
 
