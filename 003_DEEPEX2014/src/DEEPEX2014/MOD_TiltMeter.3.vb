@@ -141,6 +141,7 @@ Partial Module MOD_TiltMeter
             Dim cl As String
             Dim RET As SensorCollection = New SensorCollection(True)
             Dim OptImportInfo As Boolean = True
+            Try
 
 
             ''# get sensor info
@@ -195,7 +196,7 @@ Partial Module MOD_TiltMeter
                         SNS.HEADER_TYPE_VALUE_READ = S_COLS(ss)
                         SNS.HEADER_COLUMN_INDEX = ss + 1
                         SNS.ChannelNumber = i
-                        SNS.Name = "Ch." + SNS.ChannelNumber
+                        SNS.Name = "Ch." & SNS.ChannelNumber
                         SNS.IsActive = True
                         SNS.UNITS_RAW = GetLoadSensUnitsRaw(CELLCOLs(ss))
                         SNS.UseConversionFactor = True
@@ -214,11 +215,13 @@ Partial Module MOD_TiltMeter
                     Next
                 End If
             Catch ex As Exception
-
+                RET = Nothing
             End Try
 
 
-            FileClose(N)
+            Finally
+                FileClose(N)
+            End Try
             Return RET
 
 
@@ -325,10 +328,12 @@ Partial Module MOD_TiltMeter
 
                                     ''# add new sensor values if any
                                     If Me.Readings(MatchingReadingIndex).READ.Count <> Me.Sensors.Count Then
-                                        Dim ss As Integer = 0
-                                        For ss = Me.Readings(MatchingReadingIndex).READ.Count To Me.Sensors.Count - 1
+                                        Dim ss As Integer = Me.Readings(MatchingReadingIndex).READ.Count
+                                        For i = ss To Me.Sensors.Count - 1
                                             Me.Readings(MatchingReadingIndex).READ.Add(New SensorDataPoint)
-                                            If newRow(INDXColsFromCSV(ss)) <> "" Then Me.Readings(MatchingReadingIndex).READ(INDXSensFromCSV(ss)).RAW = newRow(INDXColsFromCSV(ss))
+                                        Next
+                                        For i = 0 To INDXColsFromCSV.Count - 1
+                                            If INDXSensFromCSV(i) >= ss AndAlso newRow(INDXColsFromCSV(i)) <> "" Then Me.Readings(MatchingReadingIndex).READ(INDXSensFromCSV(i)).RAW = newRow(INDXColsFromCSV(i))
                                         Next
                                     End If
 
@@ -436,7 +441,8 @@ Partial Module MOD_TiltMeter
 
             Dim xdate As String = s1(1) + "/" + s1(2) + "/" + y
 
-            If gTime.Length = 4 Then gTime = "0" + gTime
+            If gTime.IndexOf(":") = 1 Then gTime = "0" + gTime
+            If gTime.Length = 5 Then gTime = gTime + ":00"
 
             Dim OutDate As DateTime
             If DateTime.TryParseExact(xdate + " " + gTime, "MM/dd/yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture, Nothing, OutDate) Then
@@ -476,7 +482,8 @@ Partial Module MOD_TiltMeter
 
             Dim xdate As String = s1(1) + "/" + s1(2) + "/" + y
 
-            If gTime.Length = 4 Then gTime = "0" + gTime
+            If gTime.IndexOf(":") = 1 Then gTime = "0" + gTime
+            If gTime.Length = 5 Then gTime = gTime + ":00"
 
             Dim OutDate As DateTime
             If DateTime.TryParseExact(xdate + " " + gTime, "MM/dd/yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture, Nothing, OutDate) Then
@@ -605,6 +612,7 @@ Partial Module MOD_TiltMeter
             FileOpen(N, MyFILE, OpenMode.Input)
             ''# variables
             Dim cl As String
+            Try
             ' skip first line
             Dim dummyline As String = LineInput(N)
 
@@ -656,10 +664,12 @@ Partial Module MOD_TiltMeter
                         If MatchingReadingIndex >= 0 Then
                             ''# add new sensor values if any
                             If Me.Readings(MatchingReadingIndex).READ.Count <> Me.Sensors.Count Then
-                                Dim ss As Integer = 0
-                                For ss = Me.Readings(MatchingReadingIndex).READ.Count To Me.Sensors.Count - 1
+                                Dim ss As Integer = Me.Readings(MatchingReadingIndex).READ.Count
+                                For i = ss To Me.Sensors.Count - 1
                                     Me.Readings(MatchingReadingIndex).READ.Add(New SensorDataPoint)
-                                    If newRow(INDXColsFromCSV(ss)) <> "" Then Me.Readings(MatchingReadingIndex).READ(INDXSensFromCSV(ss)).RAW = newRow(INDXColsFromCSV(ss))
+                                Next
+                                For i = 0 To INDXColsFromCSV.Count - 1
+                                    If INDXSensFromCSV(i) >= ss AndAlso newRow(INDXColsFromCSV(i)) <> "" Then Me.Readings(MatchingReadingIndex).READ(INDXSensFromCSV(i)).RAW = newRow(INDXColsFromCSV(i))
                                 Next
                             End If
 
@@ -670,7 +680,9 @@ Partial Module MOD_TiltMeter
                 End If
             Loop
 
-            FileClose(N)
+            Finally
+                FileClose(N)
+            End Try
 
 
         End Sub
