@@ -44,10 +44,10 @@ Partial Module MOD_TiltMeter
             s(7, i) = o.Sensors(iChannel).UNITS
 
             Dim iDataIndex As Integer = o.ReturnReadingIndexOnDate(MyDATE)
-            ' With no reading for MyDATE, the units column 7 is blanked as well, and in mode 1 so
-            ' are columns 13 to 16. Column 5 is not written here.
+            ' With no reading for MyDATE, the date column 5 is blanked, and in mode 1 so are
+            ' columns 13 to 16.
             If iDataIndex < 0 Then
-                s(7, i) = " "
+                s(5, i) = " "
                 s(8, i) = " "
                 s(9, i) = " "
                 s(10, i) = " "
