@@ -401,9 +401,11 @@ Partial Module MOD_TiltMeter
                         localRawAngle = Readings(I).READ(IndexY_Deflection).RAW
                         localRawAngle = Math.Acos(localRawAngle)
                         Readings(I).READ(IndexY_Deflection).VALUE = DEG(localRawAngle)
-                        localRawAngle = Readings(I).READ(IndexZ_Deflection).RAW
-                        localRawAngle = Math.Acos(localRawAngle)
-                        Readings(I).READ(IndexZ_Deflection).VALUE = DEG(localRawAngle)
+                        If IndexZ_Deflection >= 0 Then
+                            localRawAngle = Readings(I).READ(IndexZ_Deflection).RAW
+                            localRawAngle = Math.Acos(localRawAngle)
+                            Readings(I).READ(IndexZ_Deflection).VALUE = DEG(localRawAngle)
+                        End If
                     Case 2
                         If (IndexX_Deflection) >= 0 Then
                             Readings(I).READ(IndexX_Deflection).VALUE = Me.ProcessSensorRawValue(Me.Readings(I), IndexX_Deflection, Me.Sensors(IndexX_Deflection))
