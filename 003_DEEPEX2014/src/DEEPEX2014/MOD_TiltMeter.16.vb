@@ -177,6 +177,7 @@ Partial Module MOD_TiltMeter
             AlertColor = Color.FromArgb(150, AlertColor)
             MyPath = New System.Drawing.Drawing2D.GraphicsPath
             DrawPlanCircleWithFill(g, AlertColor, AlertColor, MyG, MyI, xp, yp, MyPath, Scale, OptShowText, AlertLev, 2)
+            MyPath.Dispose()
         End Sub
 
         'NO MAP
@@ -216,6 +217,7 @@ Partial Module MOD_TiltMeter
             AlertColor = Color.FromArgb(150, AlertColor)
             MyPath = New System.Drawing.Drawing2D.GraphicsPath
             DrawPlanCircleWithFill(g, AlertColor, AlertColor, MyG, MyI, xp, yp, MyPath, Scale, OptShowText, AlertLev, 2)
+            MyPath.Dispose()
         End Sub
 
         Public Shared Sub DrawApplicableAlertsBubblesSensorListGMP(ByRef g As Graphics, ByRef L As List(Of SensorCollection), ByRef TYP_SENSOR_TO_MATCH As List(Of Integer), ByRef CHANNELS_TO_MATCH As List(Of Integer), ByRef VAL_TYPE As Integer, ByRef AL As List(Of SensorChannelAlert), ByRef GMP As GMapControl, OptShowText As Boolean, ByRef ViewFltrs As SensorFilterOptions, ByRef statPlan As MovementPlanMap, ByRef MAX_SIZE_PIXELS As Integer, ByRef UseZeroPTforsizeReference As Boolean, ByRef MyI As ProjectInformation) 'CUSTOMIZED on TYPE OF APPLICABLE DISTANCES and DATE
