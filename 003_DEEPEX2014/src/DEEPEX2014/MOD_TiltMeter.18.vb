@@ -95,6 +95,7 @@ Partial Module MOD_TiltMeter
             copy.RAW = Me.RAW
             copy.VALUE = Me.VALUE
             copy.DELTA = Me.DELTA
+            copy.AlertLevel = Me.AlertLevel
             Return copy
         End Function
 
