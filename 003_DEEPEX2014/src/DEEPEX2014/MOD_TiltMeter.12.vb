@@ -180,6 +180,9 @@ Partial Module MOD_TiltMeter
             g.FillPath(Brushes.Magenta, MyPath)
 
             g.DrawString(Name, MOD_DrawDeepEX2D.MyFontLarge, objBrush, Xpix + 25, Ypix + 5)
+            objBrush.Dispose()
+            P1.Dispose()
+            MyPath.Dispose()
         End Sub
 
         Public Sub DrawCrackMeterPlan(ByRef g As System.Drawing.Graphics, ByRef Xo As Integer, ByRef Yo As Integer, ByRef Xref As Double, _
@@ -358,6 +361,9 @@ Partial Module MOD_TiltMeter
             g.DrawPath(P1, MyPath)
 
             g.DrawString(Name, MOD_DrawDeepEX2D.MyFontLarge, objBrush, Xpix + 25, Ypix + 5)
+            objBrush.Dispose()
+            P1.Dispose()
+            MyPath.Dispose()
         End Sub
 
         ''' <summary>
@@ -555,6 +561,9 @@ Partial Module MOD_TiltMeter
             g.DrawLine(P1, Xpix, Ypix, X2, Y2)
 
             g.DrawString(Name, MOD_DrawDeepEX2D.MyFontLarge, objBrush, Xpix + 25, Ypix + 5)
+            objBrush.Dispose()
+            P1.Dispose()
+            MyArcPath.Dispose()
         End Sub
 
         Public Sub DrawTiltMeterPlanGMP_Value(ByRef g As System.Drawing.Graphics, ByRef Xo As Integer, ByRef Yo As Integer, ByRef Xref As Double, _
