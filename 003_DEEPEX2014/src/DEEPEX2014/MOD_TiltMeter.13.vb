@@ -153,6 +153,10 @@ Partial Module MOD_TiltMeter
             g.DrawLine(Pen1, X2, Y2, X1, Y1)
             g.DrawString(Me.Name, MyFontLarge, MyBrush, PX + 25, PY + 5)
 
+            MyBrush.Dispose()
+            Pen1.Dispose()
+            INSIDEpATH.Dispose()
+            MYMAT.Dispose()
         End Sub
 
         'csk METER VALUE DRAWING IN GMP
@@ -256,6 +260,9 @@ Partial Module MOD_TiltMeter
 
             g.DrawString(Me.Name, MyFontLarge, MyBrush, PX + 25, PY + 5)
 
+            MyBrush.Dispose()
+            Pen1.Dispose()
+            INSIDEpATH.Dispose()
         End Sub
         'Extensometer DRAWING
         Public Sub DrawExtensometerPlan(ByRef g As Graphics, ByRef Xo As Integer, ByRef Yo As Integer, ByRef Xref As Double, ByRef Yref As Double, ByRef Scale As Double, ByRef AxAngle As Double, ByVal OptBlack As Boolean, ByVal MarkSize As Integer, ByRef OptUsePixels As Boolean, ByVal Xpixel1 As Integer, ByVal Ypixel1 As Integer)
@@ -320,6 +327,9 @@ Partial Module MOD_TiltMeter
             g.DrawLine(Pen1, MyRect(0), MyRect(2))
             g.DrawLine(Pen1, MyRect(1), MyRect(3))
             g.DrawString(Me.Name, MyFontLarge, MyBrush, PX + 25, PY + 5)
+            MyBrush.Dispose()
+            Pen1.Dispose()
+            INSIDEpATH.Dispose()
         End Sub
         'Extensometer DRAWING IN GMP
         Public Sub DrawExtensometerPlanGMP(ByRef g As Graphics, ByRef Xo As Integer, ByRef Yo As Integer, ByRef Xref As Double, ByRef Yref As Double, ByRef Scale As Double, ByRef AxAngle As Double, ByVal OptBlack As Boolean, ByVal MarkSize As Integer, ByRef GMP As GMapControl)
@@ -375,6 +385,9 @@ Partial Module MOD_TiltMeter
             g.DrawLine(Pen1, MyRect(1), MyRect(3))
             g.DrawString(Me.Name, MyFontLarge, MyBrush, PX + 25, PY + 5)
 
+            MyBrush.Dispose()
+            Pen1.Dispose()
+            INSIDEpATH.Dispose()
         End Sub
         'water level sensor DRAWING IN GMP
         Public Sub DrawWaterLevelPlanGMP(ByRef g As Graphics, ByRef Xo As Integer, ByRef Yo As Integer, ByRef Xref As Double, ByRef Yref As Double, ByRef Scale As Double, ByRef AxAngle As Double, ByVal OptBlack As Boolean, ByVal MarkSize As Integer, ByRef OptUsePixels As Boolean, ByVal Xpixel1 As Integer, ByVal Ypixel1 As Integer, ByRef GMP As GMapControl)
@@ -418,6 +431,9 @@ Partial Module MOD_TiltMeter
             g.DrawPath(Pen1, INSIDEpATH)
 
             g.DrawString(Me.Name, MyFontLarge, MyBrush, PX + 25, PY + 5)
+            MyBrush.Dispose()
+            Pen1.Dispose()
+            INSIDEpATH.Dispose()
         End Sub
 
         'carica parte sensori di un certo tipo
