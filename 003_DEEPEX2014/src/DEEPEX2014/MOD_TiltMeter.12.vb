@@ -22,7 +22,7 @@ Partial Module MOD_TiltMeter
                 ' Yref = 3, this gives Xpix = 150 and Ypix = 170. The Double result is rounded to
                 ' Integer on assignment.
                 Xpix = Xo + (x - Xref) * Scale * Math.Cos(AxAngle) + (Yref - y) * Scale * Math.Sin(AxAngle)
-                Ypix = Yo + (x - Xref) * Scale * Math.Sin(AxAngle) + (Yref - y) * Scale * Math.Cos(AxAngle)
+                Ypix = Yo - (x - Xref) * Scale * Math.Sin(AxAngle) + (Yref - y) * Scale * Math.Cos(AxAngle)
             Else
                 ' In pixel mode, Xpixel1 and Ypixel1 are offsets from the origin scaled by Scale,
                 ' and x, y and AxAngle are ignored. Xo = 100, Xpixel1 = 4 and Scale = 10 give Xpix
@@ -99,7 +99,7 @@ Partial Module MOD_TiltMeter
                 ' Same mapping as DrawTiltMeterPlan. Keep every copy identical so each sensor type
                 ' lands on the same spot.
                 Xpix = Xo + (x - Xref) * Scale * Math.Cos(AxAngle) + (Yref - y) * Scale * Math.Sin(AxAngle)
-                Ypix = Yo + (x - Xref) * Scale * Math.Sin(AxAngle) + (Yref - y) * Scale * Math.Cos(AxAngle)
+                Ypix = Yo - (x - Xref) * Scale * Math.Sin(AxAngle) + (Yref - y) * Scale * Math.Cos(AxAngle)
             Else
                 Xpix = Xo + Xpixel1 * Scale
                 Ypix = Yo + Ypixel1 * Scale
@@ -148,7 +148,7 @@ Partial Module MOD_TiltMeter
             If OptUsePixels = False Then
                 ' Same mapping as DrawTiltMeterPlan. Keep the copies identical.
                 Xpix = Xo + (x - Xref) * Scale * Math.Cos(AxAngle) + (Yref - y) * Scale * Math.Sin(AxAngle)
-                Ypix = Yo + (x - Xref) * Scale * Math.Sin(AxAngle) + (Yref - y) * Scale * Math.Cos(AxAngle)
+                Ypix = Yo - (x - Xref) * Scale * Math.Sin(AxAngle) + (Yref - y) * Scale * Math.Cos(AxAngle)
             Else
                 Xpix = Xo + Xpixel1 * Scale
                 Ypix = Yo + Ypixel1 * Scale
@@ -195,7 +195,7 @@ Partial Module MOD_TiltMeter
             If OptUsePixels = False Then
                 ' Same mapping as DrawTiltMeterPlan. Keep the copies identical.
                 Xpix = Xo + (x - Xref) * Scale * Math.Cos(AxAngle) + (Yref - y) * Scale * Math.Sin(AxAngle)
-                Ypix = Yo + (x - Xref) * Scale * Math.Sin(AxAngle) + (Yref - y) * Scale * Math.Cos(AxAngle)
+                Ypix = Yo - (x - Xref) * Scale * Math.Sin(AxAngle) + (Yref - y) * Scale * Math.Cos(AxAngle)
             Else
                 Xpix = Xo + Xpixel1 * Scale
                 Ypix = Yo + Ypixel1 * Scale
@@ -285,7 +285,7 @@ Partial Module MOD_TiltMeter
             If OptUsePixels = False Then
                 ' Same mapping as DrawTiltMeterPlan. Keep the copies identical.
                 Xpix = Xo + (x - Xref) * Scale * Math.Cos(AxAngle) + (Yref - y) * Scale * Math.Sin(AxAngle)
-                Ypix = Yo + (x - Xref) * Scale * Math.Sin(AxAngle) + (Yref - y) * Scale * Math.Cos(AxAngle)
+                Ypix = Yo - (x - Xref) * Scale * Math.Sin(AxAngle) + (Yref - y) * Scale * Math.Cos(AxAngle)
             Else
                 Xpix = Xo + Xpixel1 * Scale
                 Ypix = Yo + Ypixel1 * Scale
@@ -328,7 +328,7 @@ Partial Module MOD_TiltMeter
             If OptUsePixels = False Then
                 ' Same mapping as DrawTiltMeterPlan. Keep the copies identical.
                 Xpix = Xo + (x - Xref) * Scale * Math.Cos(AxAngle) + (Yref - y) * Scale * Math.Sin(AxAngle)
-                Ypix = Yo + (x - Xref) * Scale * Math.Sin(AxAngle) + (Yref - y) * Scale * Math.Cos(AxAngle)
+                Ypix = Yo - (x - Xref) * Scale * Math.Sin(AxAngle) + (Yref - y) * Scale * Math.Cos(AxAngle)
             Else
                 Xpix = Xo + Xpixel1 * Scale
                 Ypix = Yo + Ypixel1 * Scale

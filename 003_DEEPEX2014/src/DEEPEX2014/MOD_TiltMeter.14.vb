@@ -323,7 +323,7 @@ Partial Module MOD_TiltMeter
             If OptUsePixels = False Then
                 ' With AxAngle 0 this reduces to Xo + (x - Xref)·Scale and Yo + (Yref - y)·Scale.
                 x1 = Xo + ((x - Xref) * Scale * Math.Cos(AxAngle)) + ((Yref - y) * Scale * Math.Sin(AxAngle))
-                y1 = Yo + ((x - Xref) * Scale * Math.Sin(AxAngle)) + ((Yref - y) * Scale * Math.Cos(AxAngle))
+                y1 = Yo - ((x - Xref) * Scale * Math.Sin(AxAngle)) + ((Yref - y) * Scale * Math.Cos(AxAngle))
             Else
                 x1 = Xo + (Xpixel1 * Scale)
                 y1 = Yo + (Ypixel1 * Scale)
@@ -338,7 +338,7 @@ Partial Module MOD_TiltMeter
                     azimuthtoplot = thischan.DIRECTION
                     If OptUsePixels = False Then
                         x1 = Xo + ((thischan.x - Xref) * Scale * Math.Cos(AxAngle)) + ((Yref - thischan.y) * Scale * Math.Sin(AxAngle))
-                        y1 = Yo + ((thischan.x - Xref) * Scale * Math.Sin(AxAngle)) + ((Yref - thischan.y) * Scale * Math.Cos(AxAngle))
+                        y1 = Yo - ((thischan.x - Xref) * Scale * Math.Sin(AxAngle)) + ((Yref - thischan.y) * Scale * Math.Cos(AxAngle))
                     Else
                         x1 = Xo + (Xpixel1 * Scale)
                         y1 = Yo + (Ypixel1 * Scale)
@@ -384,7 +384,7 @@ Partial Module MOD_TiltMeter
             If OptUsePixels = False Then
 
                 x1 = Xo + ((x - Xref) * Scale * Math.Cos(AxAngle)) + ((Yref - y) * Scale * Math.Sin(AxAngle))
-                y1 = Yo + ((x - Xref) * Scale * Math.Sin(AxAngle)) + ((Yref - y) * Scale * Math.Cos(AxAngle))
+                y1 = Yo - ((x - Xref) * Scale * Math.Sin(AxAngle)) + ((Yref - y) * Scale * Math.Cos(AxAngle))
             Else
                 x1 = Xo + (Xpixel1 * Scale)
                 y1 = Yo + (Ypixel1 * Scale)
@@ -398,7 +398,7 @@ Partial Module MOD_TiltMeter
                     azimuthtoplot = thischan.DIRECTION
                     If OptUsePixels = False Then
                         x1 = Xo + ((thischan.x - Xref) * Scale * Math.Cos(AxAngle)) + ((Yref - thischan.y) * Scale * Math.Sin(AxAngle))
-                        y1 = Yo + ((thischan.x - Xref) * Scale * Math.Sin(AxAngle)) + ((Yref - thischan.y) * Scale * Math.Cos(AxAngle))
+                        y1 = Yo - ((thischan.x - Xref) * Scale * Math.Sin(AxAngle)) + ((Yref - thischan.y) * Scale * Math.Cos(AxAngle))
                     Else
                         x1 = Xo + (Xpixel1 * Scale)
                         y1 = Yo + (Ypixel1 * Scale)
