@@ -274,7 +274,7 @@ Module MOD_InclinoViewer
                 ' Site coordinates are rotated by AxAngle, and Y is taken as Yref - Y_Point
                 ' because screen Y grows downward.
                 P1.X = Xo + (Me.X_Point - Xref) * Scale * Math.Cos(AxAngle) + (Yref - Me.Y_Point) * Scale * Math.Sin(AxAngle)
-                P1.Y = Yo + (Me.X_Point - Xref) * Scale * Math.Sin(AxAngle) + (Yref - Me.Y_Point) * Scale * Math.Cos(AxAngle)
+                P1.Y = Yo - (Me.X_Point - Xref) * Scale * Math.Sin(AxAngle) + (Yref - Me.Y_Point) * Scale * Math.Cos(AxAngle)
             Else
                 ' In pixel mode the stored pixel offsets are scaled by Scale about Xo, Yo.
                 P1.X = Xo + (Xpixel1 * Scale)
@@ -421,7 +421,7 @@ Module MOD_InclinoViewer
             MyPen.Color = Color.FromArgb(Transparency, Me.MyColor.R, Me.MyColor.G, Me.MyColor.B)
             If OptUsePixels = False Then
                 P1.X = Xo + (Me.X_Point - Xref) * Scale * Math.Cos(AxAngle) + (Yref - Me.Y_Point) * Scale * Math.Sin(AxAngle)
-                P1.Y = Yo + (Me.X_Point - Xref) * Scale * Math.Sin(AxAngle) + (Yref - Me.Y_Point) * Scale * Math.Cos(AxAngle)
+                P1.Y = Yo - (Me.X_Point - Xref) * Scale * Math.Sin(AxAngle) + (Yref - Me.Y_Point) * Scale * Math.Cos(AxAngle)
             Else
                 P1.X = Xo + (Xpixel1)
                 P1.Y = Yo + (Ypixel1)
@@ -501,7 +501,7 @@ L0:
 
             If OptUsePixels = False Then
                 P1.X = Xo + (Me.X_Point - Xref) * Scale * Math.Cos(AxAngle) + (Yref - Me.Y_Point) * Scale * Math.Sin(AxAngle)
-                P1.Y = Yo + (Me.X_Point - Xref) * Scale * Math.Sin(AxAngle) + (Yref - Me.Y_Point) * Scale * Math.Cos(AxAngle)
+                P1.Y = Yo - (Me.X_Point - Xref) * Scale * Math.Sin(AxAngle) + (Yref - Me.Y_Point) * Scale * Math.Cos(AxAngle)
             Else
                 P1.X = Xo + (Xpixel1 * Scale)
                 P1.Y = Yo + (Ypixel1 * Scale)
