@@ -538,7 +538,7 @@ Partial Module MOD_DesignSectionClass
                     If WallIsActive(i, j) = False Then GoTo 1000
                     Call Return_TempUserCode(i, SoilCodeIndex, MyUserCode)
                     'always use the drained calcs here!!
-                    Staging(j).S(i).TipWedgeFS.FS = Staging(0).S(i).TipWedgeFS.ToeBaseWedgeFS(i, Staging(j).Wres, Staging(j).S(i), Me, -Staging(j).S(i).DR_Side, MyUserCode, MySoils, MyB, j, P3)
+                    Staging(j).S(i).TipWedgeFS.FS = Staging(j).S(i).TipWedgeFS.ToeBaseWedgeFS(i, Staging(j).Wres, Staging(j).S(i), Me, -Staging(j).S(i).DR_Side, MyUserCode, MySoils, MyB, j, P3)
 1000:
                 Next
             Next
