@@ -1215,6 +1215,7 @@ Public Module MOD_TrainLoads
                 Next
                 '************
             Next
+            pen1.Dispose() : pen11.Dispose()
         End Sub
 
     End Class
