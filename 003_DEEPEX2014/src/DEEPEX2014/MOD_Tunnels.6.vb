@@ -608,6 +608,9 @@ L0:
             End Try
             ' Runs even when drawing failed, since it sits outside the Try.
             If Show_MinMaxB Then PlotValuesLocalMaximaMin(x, y, g, MyG, SCLDraw, Xo, Yo, MyFillBrush, MyPen, Offset, VALI, VALJ, iR, MyUnit, OptTypeValSwitch, fixAngle)
+            myFont.Dispose()
+            b.Dispose()
+            c.Dispose()
 
         End Sub
 
