@@ -220,17 +220,13 @@ Module MOD_UtilityDamageCalculator
                     If MOD_BuildingDamageCalculator.iEX1 >= .Count Then
                         Exit For
                     End If
-                    ' iEX1 and iEX2 are shared module fields, and they are the only way a slice
-                    ' reaches its worker.
                     MOD_BuildingDamageCalculator.iEX2 = Math.Min(MOD_BuildingDamageCalculator.iEX1 + ConstItems, .Count - 1)
                     MOD_BuildingDamageCalculator.BuildDamageThreaders.Add(New BuildingDamageCalculatorWithThreads With {.i1 = MOD_BuildingDamageCalculator.iEX1, .i2 = MOD_BuildingDamageCalculator.iEX2})
-                    ThreadList.Add(New System.Threading.Thread(AddressOf CalculateUtilityListForThreadFEM3D))
+                    Dim s1 As Integer = MOD_BuildingDamageCalculator.iEX1
+                    Dim s2 As Integer = MOD_BuildingDamageCalculator.iEX2
+                    ThreadList.Add(New System.Threading.Thread(Sub() CalculateUtilListFEM3D(Project3D.LineDisplacementResults, Project3D, s1, s2)))
                     ThreadList.Item(iX).Priority = System.Threading.ThreadPriority.Highest
                     ThreadList.Item(iX).Start()
-                    ' The new worker copies iEX1 and iEX2 into locals when it starts, and this
-                    ' pause gives it time to do that before the next pass overwrites them. Without
-                    ' the pause two workers can take the same slice and another slice is never
-                    ' taken.
                     ModMain.wait(0.1)
                     MOD_BuildingDamageCalculator.iEX1 = MOD_BuildingDamageCalculator.iEX2 + 1
                 Next
