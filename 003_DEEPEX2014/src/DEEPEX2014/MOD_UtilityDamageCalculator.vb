@@ -256,6 +256,7 @@ Module MOD_UtilityDamageCalculator
                         CalculateDamageOnLineResults3D_FEM_AllStages(P3.LineDisplacementResults(iX), Nst, P3.GeneralInfo, P3)
                         Dim U1 = P3.UtilityLines(ToBeCalculated(iX))
                         SetDamageCategoriesOneUtility(P3, P3.LineDisplacementResults(iX).MAT_TYPE, P3.LineDisplacementResults(iX), P3.LineDisplacementResults(iX).DiamDX, U1.DamageProfileTag, U1.PercentCondition)
+                        P3.LineDisplacementResults(iX).SetMax()
 
 
                         ' Passing this line's maxima here and again in the loop below gives the
