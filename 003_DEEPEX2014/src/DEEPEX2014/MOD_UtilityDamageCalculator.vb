@@ -1458,6 +1458,7 @@ Module MOD_UtilityDamageCalculator
 
                         Dim MyTPen As Pen = New Pen(colx, 2)
                         g.DrawLine(MyTPen, xPREC, YPREC, xC, yC)
+                        MyTPen.Dispose()
                         xPREC = xC
                         YPREC = yC
 
@@ -1488,6 +1489,7 @@ Module MOD_UtilityDamageCalculator
                     Dim colx = interpolatedColor(BB)
                     Dim MyBrush As SolidBrush = New SolidBrush(colx)
                     g.DrawString(Math.Round(RES.RES(I1).StrainAxial * 100, 3) & "%", MyFontSmall, MyBrush, xC, yC)
+                    MyBrush.Dispose()
                 Next
             End If
 
@@ -1527,6 +1529,7 @@ Module MOD_UtilityDamageCalculator
 
                         Dim MyTPen As Pen = New Pen(colx, 2)
                         g.DrawLine(MyTPen, xPREC, YPREC, xC, yC)
+                        MyTPen.Dispose()
                         xPREC = xC
                         YPREC = yC
 
@@ -1557,6 +1560,7 @@ Module MOD_UtilityDamageCalculator
                     Dim colx = interpolatedColor(BB)
                     Dim MyBrush As SolidBrush = New SolidBrush(colx)
                     g.DrawString(Math.Round(RES.RES(I1).ShearStrainZ * 100, 3) & "%", MyFontSmall, MyBrush, xC, yC)
+                    MyBrush.Dispose()
                 Next
             End If
 
@@ -1596,6 +1600,7 @@ Module MOD_UtilityDamageCalculator
 
                         Dim MyTPen As Pen = New Pen(colx, 2)
                         g.DrawLine(MyTPen, xPREC, YPREC, xC, yC)
+                        MyTPen.Dispose()
                         xPREC = xC
                         YPREC = yC
 
@@ -1626,6 +1631,7 @@ Module MOD_UtilityDamageCalculator
                     Dim colx = interpolatedColor(BB)
                     Dim MyBrush As SolidBrush = New SolidBrush(colx)
                     g.DrawString(Math.Round(RES.RES(I1).ShearStrainH * 100, 3) & "%", MyFontSmall, MyBrush, xC, yC)
+                    MyBrush.Dispose()
                 Next
             End If
 
@@ -1664,6 +1670,7 @@ Module MOD_UtilityDamageCalculator
 
                         Dim MyTPen As Pen = New Pen(colx, 2)
                         g.DrawLine(MyTPen, xPREC, YPREC, xC, yC)
+                        MyTPen.Dispose()
                         xPREC = xC
                         YPREC = yC
 
@@ -1694,6 +1701,7 @@ Module MOD_UtilityDamageCalculator
                     Dim colx = interpolatedColor(BB)
                     Dim MyBrush As SolidBrush = New SolidBrush(colx)
                     g.DrawString(Math.Round(RES.RES(I1).ShearStrainCOMB * 100, 3) & "%", MyFontSmall, MyBrush, xC, yC)
+                    MyBrush.Dispose()
                 Next
             End If
 
@@ -1739,6 +1747,7 @@ Module MOD_UtilityDamageCalculator
                         Dim MyTPen As Pen = New Pen(colx, MyWidth)
 
                         g.DrawLine(MyTPen, xPREC, YPREC, xC, yC)
+                        MyTPen.Dispose()
                         xPREC = xC
                         YPREC = yC
 
@@ -1769,6 +1778,7 @@ Module MOD_UtilityDamageCalculator
                     Dim colx = interpolatedColor(BB)
                     Dim MyBrush As SolidBrush = New SolidBrush(colx)
                     g.DrawString(Math.Round(RES.RES(I1).CategoryScore, 1), MyFontSmall, MyBrush, xC, yC)
+                    MyBrush.Dispose()
                 Next
             End If
 
