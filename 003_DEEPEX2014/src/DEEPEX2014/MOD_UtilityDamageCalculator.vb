@@ -1438,6 +1438,7 @@ Module MOD_UtilityDamageCalculator
         Public Shared Sub DrawAxialStrainPoints(ByRef RES As NodeResult3DSET, ByRef g As Drawing.Graphics, ByRef MyG As GraphSetting, ByRef MyXo As Integer, ByRef MyYo As Integer, Optional CheckLims As Boolean = False)
             If RES Is Nothing Then Exit Sub
             If RES.RES Is Nothing Then Exit Sub
+            If RES.RES.Count = 0 Then Exit Sub
 
             Dim Lmaxx As Double = 6.0
 
@@ -1509,6 +1510,7 @@ Module MOD_UtilityDamageCalculator
         Public Shared Sub DrawShearStrainVPoints(ByRef RES As NodeResult3DSET, ByRef g As Drawing.Graphics, ByRef MyG As GraphSetting, ByRef MyXo As Integer, ByRef MyYo As Integer, Optional CheckLims As Boolean = False)
             If RES Is Nothing Then Exit Sub
             If RES.RES Is Nothing Then Exit Sub
+            If RES.RES.Count = 0 Then Exit Sub
 
             Dim Lmaxx As Double = 6.0
 
@@ -1580,6 +1582,7 @@ Module MOD_UtilityDamageCalculator
         Public Shared Sub DrawShearStrainHPoints(ByRef RES As NodeResult3DSET, ByRef g As Drawing.Graphics, ByRef MyG As GraphSetting, ByRef MyXo As Integer, ByRef MyYo As Integer, Optional CheckLims As Boolean = False)
             If RES Is Nothing Then Exit Sub
             If RES.RES Is Nothing Then Exit Sub
+            If RES.RES.Count = 0 Then Exit Sub
 
             Dim Lmaxx As Double = 6.0
 
@@ -1652,6 +1655,7 @@ Module MOD_UtilityDamageCalculator
         Public Shared Sub DrawShearStrainCPoints(ByRef RES As NodeResult3DSET, ByRef g As Drawing.Graphics, ByRef MyG As GraphSetting, ByRef MyXo As Integer, ByRef MyYo As Integer, Optional CheckLims As Boolean = False)
             If RES Is Nothing Then Exit Sub
             If RES.RES Is Nothing Then Exit Sub
+            If RES.RES.Count = 0 Then Exit Sub
 
             Dim maxStrain As Double = 0.003
 
@@ -1726,6 +1730,7 @@ Module MOD_UtilityDamageCalculator
         Public Shared Sub DrawDamageScorePoints(ByRef RES As NodeResult3DSET, ByRef g As Drawing.Graphics, ByRef MyG As GraphSetting, ByRef MyXo As Integer, ByRef MyYo As Integer, ByRef DiamL As Double, Optional CheckLims As Boolean = False)
             If RES Is Nothing Then Exit Sub
             If RES.RES Is Nothing Then Exit Sub
+            If RES.RES.Count = 0 Then Exit Sub
 
             Dim MaxDamageScore1 As Double = 3
 
