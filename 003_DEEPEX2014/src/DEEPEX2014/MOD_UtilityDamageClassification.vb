@@ -1175,9 +1175,10 @@ NXT:
             Next
         End Sub
         Public Sub MultiplyX(ByRef l As List(Of Dpoint), ByRef U As UnitConversion)
-            For Each E As Dpoint In l
-                E.X *= U.L
-                E.X = Math.Round(E.X, 3)
+            For iX As Integer = 0 To l.Count - 1
+                Dim pt As Dpoint = l(iX)
+                pt.X = Math.Round(pt.X * U.L, 3)
+                l(iX) = pt
             Next
         End Sub
         Public Sub MultiplyY(ByRef l As List(Of Dpoint), ByRef m As Double)
