@@ -391,7 +391,7 @@ Partial Module MOD_WaleBeams
                     ' is read as stored whatever RadiusType is.
                     kVal = E * Anet * CoefF / ((Ri) ^ 2)
                     tempCalc = "* kVal=  E * Anet /  R^2 =  "
-                    tempCalc = tempCalc & Math.Round(E, 1) & " * " & Math.Round(Anet, MyI.RoundIX + 6) & " / " & Math.Round(Ri, 3) & "^2 = " & Math.Round(kVal, 8)
+                    tempCalc = tempCalc & Math.Round(E, 1) & " * " & Math.Round(Anet, Math.Min(MyI.RoundIX + 6, 10)) & " / " & Math.Round(Ri, 3) & "^2 = " & Math.Round(kVal, 8)
 
 
             End Select
