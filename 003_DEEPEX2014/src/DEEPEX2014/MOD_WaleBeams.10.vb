@@ -63,7 +63,7 @@ Partial Module MOD_WaleBeams
                             'with formula k = 384EI/ L^4
                             kVal = 384 * E * Ixx * ValCorrect / (L) ^ 4
                             tempCalc = "* kVal= 384 * E * Ixx /  L^4 = 384 * "
-                            tempCalc &= Round(E, 1) & " * " & Round(Ixx, MyI.RoundIX + 6) & " / " & Round(L, 3) & "^4 = " & Round(kVal, 8)
+                            tempCalc &= Round(E, 1) & " * " & Round(Ixx, Min(MyI.RoundIX + 6, 10)) & " / " & Round(L, 3) & "^4 = " & Round(kVal, 8)
                     End Select
                 Case 1, 2
                     RadiusVal = R
@@ -71,7 +71,7 @@ Partial Module MOD_WaleBeams
                     'with formula k = Anet*E/R^2
                     kVal = E * Arealocal * ValCorrect / (RadiusVal) ^ 2
                     tempCalc = "* kVal=  E * Anet /  R^2 =  "
-                    tempCalc &= Round(E, 1) & " * " & Round(Arealocal, MyI.RoundIX + 6) & " / " & Round(RadiusVal, 3) & "^2 = " & Round(kVal, 8)
+                    tempCalc &= Round(E, 1) & " * " & Round(Arealocal, Min(MyI.RoundIX + 6, 10)) & " / " & Round(RadiusVal, 3) & "^2 = " & Round(kVal, 8)
                 Case Else
             End Select
             tempCalc &= vbCrLf
