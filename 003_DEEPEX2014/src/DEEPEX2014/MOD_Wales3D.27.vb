@@ -770,7 +770,7 @@ Partial Module MOD_Wales3D
                 'modify the original variables st=tartWalerIndex1 and EndWalerIndex2 if the waler is loaded from an extension
                 'in this case we set the index to (-3) for the  corresponding connection to realize is part of the previous connection
                 WalerExtStartIndex = GetStartWalerIndex(P3.WaleSegments, True)
-                WalerExtEndIndex = GetStartWalerIndex(P3.WaleSegments, True)
+                WalerExtEndIndex = GetEndWalerIndex(P3.WaleSegments, True)
 
                 ' The -3 code marks an end as loaded from the previous waler.
                 ' SetWalerBeamFixitySetsFreeEnds then adds neither a pin nor a free end for it.
