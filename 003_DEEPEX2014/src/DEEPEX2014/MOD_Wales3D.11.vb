@@ -257,7 +257,7 @@ Partial Module MOD_Wales3D
                     If MyWaler.l(flag) >= LSH(I - 1) And MyWaler.l(flag + 1) <= LSH(I) Then
                         ll.elementlist(I - 1).inputDistributedLoad(MyWaler.l(flag) - LSH(I - 1), MyWaler.l(flag + 1) - LSH(I - 1), -MyWaler.RES(MyN).wi(flag), -MyWaler.RES(MyN).wj(flag + 1))
                         GoTo skipit
-                    ElseIf MyWaler.l(flag) > LSH(I - 1) And MyWaler.l(flag) * 1.0001 < LSH(I) And MyWaler.l(flag + 1) > LSH(I) Then
+                    ElseIf MyWaler.l(flag) >= LSH(I - 1) And MyWaler.l(flag) * 1.0001 < LSH(I) And MyWaler.l(flag + 1) > LSH(I) Then
                         Dim fmax As Object = MyWaler.RES(MyN).wi(flag) + (MyWaler.RES(MyN).wj(flag + 1) - MyWaler.RES(MyN).wi(flag)) * (LSH(I) - MyWaler.l(flag)) / (MyWaler.l(flag + 1) - MyWaler.l(flag))
                         ll.elementlist(I - 1).inputDistributedLoad(MyWaler.l(flag) - LSH(I - 1), LSH(I) - LSH(I - 1), -MyWaler.RES(MyN).wi(flag), -fmax)
                         ll.elementlist(I).inputDistributedLoad(0.0001, MyWaler.l(flag + 1) - LSH(I), -fmax, -MyWaler.RES(MyN).wj(flag + 1))
