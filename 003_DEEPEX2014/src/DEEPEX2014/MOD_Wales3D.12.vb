@@ -302,7 +302,7 @@ LoopAgain:
                         '2- la seconda traversa esiste e resta nella etichetta 
                         '   dello stage in esame
                         Exit For
-                    ElseIf Math.Round(MyWaler.l(XX), 5) > Math.Round(WalerRadial(I - 1), 5) And Math.Round(MyWaler.l(XX), 5) < Math.Round(WalerRadial(I), 5) And Math.Round(MyWaler.l(XX + 1), 5) > Math.Round(WalerRadial(I), 5) Then
+                    ElseIf Math.Round(MyWaler.l(XX), 5) >= Math.Round(WalerRadial(I - 1), 5) And Math.Round(MyWaler.l(XX), 5) < Math.Round(WalerRadial(I), 5) And Math.Round(MyWaler.l(XX + 1), 5) > Math.Round(WalerRadial(I), 5) Then
                         XTeorIni = RES_MyN.wi(XX) + ((RES_MyN.wj(XX + 1) - RES_MyN.wi(XX)) * (WalerRadial(I) - MyWaler.l(XX)) / (MyWaler.l(XX + 1) - MyWaler.l(XX)))
                         MY3Dana.elementlist(I - 1).inputDistributedLoad(MyWaler.l(XX) - WalerRadial(I - 1), WalerRadial(I) - WalerRadial(I - 1), -RES_MyN.wi(XX), -XTeorIni)
                         Try
