@@ -155,7 +155,7 @@ Partial Module MOD_Wales3D
                         mya.elementlist(j - 1).inputDistributedLoad(MyWaler.l(i) - LsSS(j - 1), MyWaler.l(i + 1) - LsSS(j - 1), -MyWaler.RES(MyN).wi(i), -MyWaler.RES(MyN).wj(i + 1))
                         Exit For
                     End If
-                    If Math.Round(MyWaler.l(i), 5) > Math.Round(LsSS(j - 1), 5) And Math.Round(MyWaler.l(i), 5) < Math.Round(LsSS(j), 5) And Math.Round(MyWaler.l(i + 1), 5) > Math.Round(LsSS(j), 5) Then
+                    If Math.Round(MyWaler.l(i), 5) >= Math.Round(LsSS(j - 1), 5) And Math.Round(MyWaler.l(i), 5) < Math.Round(LsSS(j), 5) And Math.Round(MyWaler.l(i + 1), 5) > Math.Round(LsSS(j), 5) Then
                         'load segment crosses a node: split it
                         WMid = MyWaler.RES(MyN).wi(i) + (MyWaler.RES(MyN).wj(i + 1) - MyWaler.RES(MyN).wi(i)) * (LsSS(j) - MyWaler.l(i)) / (MyWaler.l(i + 1) - MyWaler.l(i))
                         mya.elementlist(j - 1).inputDistributedLoad(MyWaler.l(i) - LsSS(j - 1), LsSS(j) - LsSS(j - 1), -MyWaler.RES(MyN).wi(i), -WMid)
