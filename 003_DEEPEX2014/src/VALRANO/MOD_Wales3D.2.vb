@@ -203,7 +203,7 @@ Partial Module MOD_Wales3D
                         analysis3.elementlist(J - 1).inputDistributedLoad(MyWaler.l(I) - AF_Lenght(J - 1), MyWaler.l(I + 1) - AF_Lenght(J - 1), -RES_MyN.wi(I), -RES_MyN.wj(I + 1))
                         Exit For
 
-                    ElseIf Math.Round(MyWaler.l(I), 5) > Math.Round(AF_Lenght(J - 1), 5) And Math.Round(MyWaler.l(I), 5) < Math.Round(AF_Lenght(J), 5) And Math.Round(MyWaler.l(I + 1), 5) > Math.Round(AF_Lenght(J), 5) Then
+                    ElseIf Math.Round(MyWaler.l(I), 5) >= Math.Round(AF_Lenght(J - 1), 5) And Math.Round(MyWaler.l(I), 5) < Math.Round(AF_Lenght(J), 5) And Math.Round(MyWaler.l(I + 1), 5) > Math.Round(AF_Lenght(J), 5) Then
                         ' A load segment that straddles node AF_Lenght(J) is split there, with the
                         ' intensity at the node interpolated linearly. For example, wi=10, wj=20
                         ' over 2..6 with a node at 4 gives cLoad = 10 + 10*2/4 = 15.
