@@ -482,7 +482,7 @@ Partial Module MOD_Wales3D
                         ' being loaded twice.
                         Exit For
 
-                    ElseIf (Math.Round(MyWaler.l(I), 5) > Math.Round(listReducedUniquePositions(J - 1), 5)) And _
+                    ElseIf (Math.Round(MyWaler.l(I), 5) >= Math.Round(listReducedUniquePositions(J - 1), 5)) And _
                      (Math.Round(MyWaler.l(I), 5) < Math.Round(listReducedUniquePositions(J), 5)) And _
                       (Math.Round(MyWaler.l(I + 1), 5) > Math.Round(listReducedUniquePositions(J), 5)) Then
                         '1 Load east
@@ -506,7 +506,7 @@ Partial Module MOD_Wales3D
 
 
             'Include Forces along segment
-            For I = 0 To MyWaler.l.GetUpperBound(0) - 1
+            For I = 0 To MyWaler.l.GetUpperBound(0)
                 For J = 1 To listReducedUniquePositions.Count - 1
                     ' A point load is placed on the first element whose closed range contains the
                     ' station. A load exactly on a node therefore goes to the end of the element
