@@ -277,7 +277,7 @@ Partial Module MOD_Wales3D
                     ic += 1
                 End If
                 ic = 0
-                If startindex < 0 And endindex < 0 Then
+                If startindex < 0 Or endindex < 0 Then
                     MyActiveSupportCount = 0
                 End If
                 If startindex >= 0 And endindex < 0 Then
@@ -285,9 +285,8 @@ Partial Module MOD_Wales3D
                 End If
 
                 ' MyActiveSupportCount is reset to zero whenever the wale has a free end, so the
-                ' loop then reads one reaction per support. When only the start is free, the bound
-                ' shrinks by the one extra start node. The I-th support is read from reaction row
-                ' 2*I+2, so I=0 reads row 2 and I=1 reads row 4.
+                ' loop then reads one reaction per support. The I-th support is read from reaction
+                ' row 2*I+2, so I=0 reads row 2 and I=1 reads row 4.
                 For I = 0 To ActiveSupports - MyActiveSupportCount
                     SumStrutReactions(ic) = reactions(2 * I + 2, 1)
                     ic += 1
