@@ -74,7 +74,7 @@ Partial Module MOD_Wales3D
                 MyWaler.RES(MyN).MyXML(i).Add_SimpleText("Point at x= " & Math.Round(MyWaler.x(i), 3) & DS.ProjectInfo.UnitL)
                 MyWaler.RES(MyN).MyXML(i).Add_SimpleText("Point at y= " & Math.Round(MyWaler.y(i), 3) & DS.ProjectInfo.UnitL)
                 Dim V As Double = Math.Max(Math.Abs(MyWaler.RES(MyN).VI(i)), Math.Abs(MyWaler.RES(MyN).VJ(i)))
-                V = Math.Max(Math.Abs(MyWaler.RES(MyN).VYI(i)), Math.Abs(MyWaler.RES(MyN).VYJ(i)))
+                V = Math.Max(V, Math.Max(Math.Abs(MyWaler.RES(MyN).VYI(i)), Math.Abs(MyWaler.RES(MyN).VYJ(i))))
                 ' Section type at this point: -1 or 0 inner, 1 hydraulic outer, 2 hydraulic inner,
                 ' 3 transition. Type -1 gets the inner section check but no joint check.
                 ATTi = getSegmentTypeAt(MyWaler.l(i), HYDsegs)
