@@ -309,7 +309,7 @@ Partial Module MOD_Wales3D
 
 
             'Offset for wall
-            If Me.OffsetFromWallType > 0 And Me.OffsetFromWall > 0 Then
+            If GetStartEndNodes.Count > 1 AndAlso Me.OffsetFromWallType > 0 And Me.OffsetFromWall > 0 Then
 
 
                 Dim S1ang As Double = Mod_Math.FindAnglefromX(GetStartEndNodes(0), GetStartEndNodes(1))
