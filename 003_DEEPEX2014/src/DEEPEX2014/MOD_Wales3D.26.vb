@@ -31,12 +31,11 @@ Partial Module MOD_Wales3D
 
             End If
 
-            ' The end case mirrors the start: the adjacent load is added to the entry indexed by
-            ' LP's last position.
+            ' The end case mirrors the start: the adjacent load is added to the last load entry.
             If Me.EndWalerIndex = -3 And LPLOADS.Count > 0 Then
                 Dim Qend As Double = 0
                 Dim iend As Integer
-                iend = LP.Count - 1
+                iend = Math.Min(LP.Count, LPLOADS.Count) - 1
                 Qend = Me.CalculateLineLoadDueToAdjWallSegmentsPointLoad(MyN, N2, WP, NN, NV, iend)
                 LPLOADS(iend) += Qend
             End If
