@@ -1,0 +1,89 @@
+Imports DEEPEX2014
+Imports DEEPEX2014.MOD_Wales3D
+
+''' <summary>
+''' 3D wale segments: the surface elevation read under a point, section splitting when hydraulic
+''' walers share a section index, anchors whose stage flags end before the asked stage, the end
+''' load of a bracing line wale with a pile off the wale, and the concrete section's description.
+''' </summary>
+Public Class Wales3DTests
+
+    <Fact>
+    Public Sub SurfaceElevationIsReadFromTheTriangleUnderThePoint()
+        ' plane z = 10 + x + 2y: (7, 2) lies at 21; the search result was dropped and the unset
+        ' list was read, which threw
+        Dim dtm As New ValriLix.Dtm.sDtm
+        dtm.importFromTopoPoints(New List(Of ValriLix.Entities.sTopoPoint) From {
+            New ValriLix.Entities.sTopoPoint With {.x = 0, .y = 0, .z = 10},
+            New ValriLix.Entities.sTopoPoint With {.x = 10, .y = 0, .z = 20},
+            New ValriLix.Entities.sTopoPoint With {.x = 0, .y = 10, .z = 30},
+            New ValriLix.Entities.sTopoPoint With {.x = 10, .y = 10, .z = 40}})
+        dtm.Triangulate()
+        dtm.InitializeSearches()
+        Dim inside As Boolean
+        Assert.Equal(21.0, SurfaceElevationHelper.GetElevationFromDtmAtPoint(7, 2, dtm, inside), 9)
+        Assert.True(inside)
+        SurfaceElevationHelper.GetElevationFromDtmAtPoint(20, 2, dtm, inside)
+        Assert.False(inside)
+    End Sub
+
+    <Fact>
+    Public Sub HydraulicWalersSharingAnIndexLeaveTheSteelSectionAlone()
+        ' two hydraulic walers on hydraulic section 0 and a steel waler on steel section 0: the
+        ' pair was taken for a shared steel section, the steel waler was moved onto a clone and
+        ' the next pass found no steel waler on section 0 and threw
+        Dim P3 As New MOD_3D_Project.Project3D_Deep
+        ' a new wale section sets up its concrete section from the rebar table the program loads at start
+        If MOD_Concrete.Rebars Is Nothing Then ReDim MOD_Concrete.Rebars(0)
+        Dim W As New List(Of WaleSegment) From {
+            New WaleSegment(False, P3) With {.WalerSectionType = 1, .WL_Index = 0},
+            New WaleSegment(False, P3) With {.WalerSectionType = 1, .WL_Index = 0},
+            New WaleSegment(False, P3) With {.WalerSectionType = 0, .WL_Index = 0}}
+        Dim WS As New List(Of MOD_Wales.WaleSection) From {New MOD_Wales.WaleSection With {.Name = "WL0"}}
+        W(0).Explode_All(W, WS)
+        Assert.Equal(1, WS.Count)
+        Assert.Equal({0, 0, 0}, W.Select(Function(s) s.WL_Index).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub AnchorWhoseStagesEndEarlierIsReadAtItsLastStage()
+        ' stage 3 is asked, the anchor's flags stop at stage 1 (inactive there): it is left out
+        ' instead of its flags being read past their end
+        Dim P3 As New MOD_3D_Project.Project3D_Deep
+        Dim seg As New WaleSegment(False, P3)
+        Dim A3 As New List(Of MOD_Anchors3D.Anchor3D) From {New MOD_Anchors3D.Anchor3D With {.IsActive = {True, False}}}
+        Dim LS3() As Double = Nothing
+        Dim typ3() As Integer = Nothing
+        Dim MySD() As Integer = Nothing
+        Dim N_SP() As Integer = Nothing
+        seg.PositionAnchorArrays(A3, 3, LS3, typ3, MySD, 0, N_SP, 10.0, False, Nothing, Nothing, Nothing, Nothing, True)
+        Assert.Null(LS3)
+    End Sub
+
+    <Fact>
+    Public Sub EndLoadOfABracingLineWaleGoesOnTheLastPileOnTheWale()
+        ' a wale 10 long under 2 per length, end loaded from the previous wale (-3), piles at -1
+        ' (off the wale) and 5: the one pile on the wale takes all 20; the end load was added at
+        ' the second pile's index, past the single load
+        Dim P3 As New MOD_3D_Project.Project3D_Deep
+        Dim seg As New WaleSegment(False, P3) With {.StartWalerIndex = -1, .EndWalerIndex = -3}
+        seg.MyWaler.l = Enumerable.Range(0, 11).Select(Function(i) CDbl(i)).ToArray()
+        ReDim seg.MyWaler.RES(0)
+        seg.MyWaler.RES(0).wj = Enumerable.Repeat(2.0, 11).ToArray()
+        Dim loads As List(Of Double) = seg.PlacePilePointLoadsWithAdjacentWallsForBracingLine(0, New List(Of Double) From {-1, 5},
+            New List(Of MOD_WallPerimeters.WallPerimeter), Nothing, Nothing)
+        Assert.Equal({20.0}, loads.ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub ConcreteWaleIsDescribedWidthByHeight()
+        Dim P3 As New MOD_3D_Project.Project3D_Deep
+        Dim seg As New WaleSegment(False, P3)
+        If MOD_Concrete.Rebars Is Nothing Then ReDim MOD_Concrete.Rebars(0)
+        Dim WSEC As New MOD_Wales.WaleSection With {.Type = 1}
+        WSEC.SL.Bf = 60
+        WSEC.SL.H = 80
+        Assert.Equal("60x80", seg.ReturnWaleDescription(WSEC, False, P3))
+    End Sub
+
+End Class
