@@ -567,9 +567,13 @@ Module MOD_TrainLoadCalculator
                     Loads.Add(New DistributedLoadSoil(SurcQ(i)))
                 Next
             Else
+                ' Line loads take each stage's F_LV as well.
+                Dim stageLV As New List(Of Double)
+                For k = 0 To tempUserCode.Count - 1
+                    stageLV.Add(allSCF(2 * k))
+                Next
                 For i = 0 To LineL.GetUpperBound(0)
-                    ' Each point load receives the whole factor list, two entries per soil code.
-                    Loads.Add(New PointLoadSoil(LineL(i), allSCF))
+                    Loads.Add(New PointLoadSoil(LineL(i), stageLV))
                 Next
             End If
 
