@@ -94,7 +94,7 @@ Module MOD_UNDO
                 'Remove the current element, and replace.
                 P.RemoveAt(PN)
                 ' Reached when CurrentLevel was one below the newest entry, for example right
-                ' after one undo from the top. The top entry is replaced, so the list does not
+                ' after a redo to the newest entry. The top entry is replaced, so the list does not
                 ' grow.
                 Dim P1 As New DeepEXProjectState
                 P1.BackUpProject(P3, ItemChanged)
