@@ -43,7 +43,7 @@ Partial Module MOD_Surcharges
         'MYSIDE => -1=LEFT +1=RIGHT
         Dim MYside As Integer = 1
         Dim THETAxRad As Double = THETAxRad1
-        Dim THETAxTAN As Double = -Math.Tan(THETAxRad)
+        Dim THETAxTAN As Double
         Dim Zint(1) As Double
         Dim [iN] As Integer = EL.GetUpperBound(0)
         Dim Zproj As Double
