@@ -1113,7 +1113,6 @@ Public Module MOD_TimberDesign
                 'SCALE FOR PILE WEIGHT
                 L1.MxDL *= (T1(J).GetWeight(Timber, MyI) / BaseWEIGHT)
                 L1.MyDL *= (T1(J).GetWeight(Timber, MyI) / BaseWEIGHT)
-                BC1(J) = New Beam_Check
                 BC1(J).Lx = BC.Lx
                 BC1(J).Ly = BC.Ly
                 AnalyzePost(T1(J), L1, BC1(J), MyI, Timber(T1(J).TimbMatIndex), TC, IsCompMember, IsTempMember, MyXML)
