@@ -101,7 +101,7 @@ Partial Module MOD_TiltMeter
                     iCount += nShape
                 End If
             Else
-                For Each SLC As SensorCollection In L
+                If L.Count > 0 Then
                     'processed data: 1. roe, 2. event, 3. residual
                     If TYPS.Contains(1) Then
                         iL = SensorCollection.ReturnIndexListBasedOnGeneralType(L, 1)
@@ -219,8 +219,7 @@ Partial Module MOD_TiltMeter
                             iCount += nShape
                         End If
                     End If
-                    Exit For
-                Next
+                End If
             End If
             GetNumberOfMatchingRowsForReport = iCount
         End Function
