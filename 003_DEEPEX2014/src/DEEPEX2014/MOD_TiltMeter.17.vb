@@ -230,12 +230,12 @@ Partial Module MOD_TiltMeter
         Public Sub SetLoadSensingCrackMeter(ByVal OptReadProcessedData As Boolean)
             Me.TYPE = 5
             ConversionFactor = 0.03072
-            If OptReadProcessedData Then ConversionFactor = 1
             If OptReadProcessedData = False Then
                 UseConversionFactor = True
                 UNITS_RAW = "digits"
                 UNITS = "mm"
             Else
+                ConversionFactor = 1
                 UseConversionFactor = False
                 UNITS_RAW = "mm"
                 UNITS = "mm"
