@@ -276,6 +276,26 @@ Partial Module MOD_TiltMeter
 
         End Function
         ''' <summary>
+        ''' Sets each index to the last channel of its type; a type with no channel leaves its index
+        ''' as it was.
+        ''' </summary>
+        Private Sub FindTiltMeterChannelIndexes(ByRef iTemperature As Integer, ByRef iX As Integer, ByRef iY As Integer, ByRef iZ As Integer, ByRef iAngleDeg As Integer)
+            For I As Integer = 0 To Me.Sensors.Count - 1
+                Select Case Me.Sensors(I).TYPE
+                    Case Tilt_Meter_Type.thermometer_C
+                        iTemperature = I
+                    Case Tilt_Meter_Type.deflection_X_mV
+                        iX = I
+                    Case Tilt_Meter_Type.deflection_Y_mV
+                        iY = I
+                    Case Tilt_Meter_Type.deflection_Z_mV
+                        iZ = I
+                    Case Tilt_Meter_Type.VWtilt
+                        iAngleDeg = I
+                End Select
+            Next
+        End Sub
+        ''' <summary>
         ''' Converts tiltmeter X/Y/Z channels to angles and computes deltas from the first reading.
         ''' It adds two results, XY tilt magnitude and tilt direction. It needs an X and a Y
         ''' deflection channel and the VWtilt channel that gives each reading's mode.
@@ -301,21 +321,7 @@ Partial Module MOD_TiltMeter
 
             'if X axis and y axis deflection is not available, exit
             Dim I As Integer
-            For I = 0 To Me.Sensors.Count - 1
-                Select Case Me.Sensors(I).TYPE
-                    Case Tilt_Meter_Type.thermometer_C
-                        IndexTEMPERATURE = I
-                    Case Tilt_Meter_Type.deflection_X_mV
-                        IndexX_Deflection = I
-                    Case Tilt_Meter_Type.deflection_Y_mV
-                        IndexY_Deflection = I
-                    Case Tilt_Meter_Type.deflection_Z_mV
-                        IndexZ_Deflection = I
-                    Case Tilt_Meter_Type.VWtilt
-                        IndexAngleDeg = I
-
-                End Select
-            Next
+            FindTiltMeterChannelIndexes(IndexTEMPERATURE, IndexX_Deflection, IndexY_Deflection, IndexZ_Deflection, IndexAngleDeg)
             ' Z is not checked here; the blocks below skip Z when it is absent.
             If IndexX_Deflection < 0 Or IndexY_Deflection < 0 Or IndexAngleDeg < 0 Then Exit Sub
             Dim TMP_TYPE As Integer
@@ -373,19 +379,8 @@ Partial Module MOD_TiltMeter
                             ' move.
                             For K As Integer = 0 To Me.Sensors.Count - 1
                                 Me.Sensors(K).ChannelNumber = K
-                                Select Case Me.Sensors(K).TYPE
-                                    Case Tilt_Meter_Type.thermometer_C
-                                        IndexTEMPERATURE = K
-                                    Case Tilt_Meter_Type.deflection_X_mV
-                                        IndexX_Deflection = K
-                                    Case Tilt_Meter_Type.deflection_Y_mV
-                                        IndexY_Deflection = K
-                                    Case Tilt_Meter_Type.deflection_Z_mV
-                                        IndexZ_Deflection = K
-                                    Case Tilt_Meter_Type.VWtilt
-                                        IndexAngleDeg = K
-                                End Select
                             Next
+                            FindTiltMeterChannelIndexes(IndexTEMPERATURE, IndexX_Deflection, IndexY_Deflection, IndexZ_Deflection, IndexAngleDeg)
                             channelsReordered = True
                             ' Every reading's columns get the same move, so READ(k) stays aligned
                             ' with Sensors(k).
