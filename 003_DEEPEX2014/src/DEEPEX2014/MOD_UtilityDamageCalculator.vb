@@ -224,7 +224,7 @@ Module MOD_UtilityDamageCalculator
                     MOD_BuildingDamageCalculator.BuildDamageThreaders.Add(New BuildingDamageCalculatorWithThreads With {.i1 = MOD_BuildingDamageCalculator.iEX1, .i2 = MOD_BuildingDamageCalculator.iEX2})
                     Dim s1 As Integer = MOD_BuildingDamageCalculator.iEX1
                     Dim s2 As Integer = MOD_BuildingDamageCalculator.iEX2
-                    ThreadList.Add(New System.Threading.Thread(Sub() CalculateUtilListFEM3D(Project3D.LineDisplacementResults, Project3D, s1, s2)))
+                    ThreadList.Add(New System.Threading.Thread(Sub() CalculateUtilityListForThreadFEM3D(s1, s2)))
                     ThreadList.Item(iX).Priority = System.Threading.ThreadPriority.Highest
                     ThreadList.Item(iX).Start()
                     ModMain.wait(0.1)
@@ -354,7 +354,7 @@ Module MOD_UtilityDamageCalculator
                     MOD_BuildingDamageCalculator.BuildDamageThreaders.Add(New BuildingDamageCalculatorWithThreads With {.i1 = MOD_BuildingDamageCalculator.iEX1, .i2 = MOD_BuildingDamageCalculator.iEX2})
                     Dim s1 As Integer = MOD_BuildingDamageCalculator.iEX1
                     Dim s2 As Integer = MOD_BuildingDamageCalculator.iEX2
-                    ThreadList.Add(New System.Threading.Thread(Sub() CalculateUtilList(Project3D.LineDisplacementResults, GlobalSettlements3D, Project3D, ndtmSETTL, s1, s2)))
+                    ThreadList.Add(New System.Threading.Thread(Sub() CalculateUtilityListForThread(s1, s2)))
                     ThreadList.Item(iX).Priority = System.Threading.ThreadPriority.Highest
                     ThreadList.Item(iX).Start()
                     ModMain.wait(0.1)
@@ -1122,14 +1122,11 @@ Module MOD_UtilityDamageCalculator
 
 
         ''' <summary>
-        ''' Runs CalculateUtilList on the slice held in iEX1 and iEX2. It must copy iEX1 and
-        ''' iEX2 before the caller advances them. It works on the global Project3D and
-        ''' GlobalSettlements3D, not on the caller's arguments.
+        ''' Worker entry point for GenerateAndCalculateForAllUtilsWithThreads: runs CalculateUtilList
+        ''' on the slice i1..i2. It works on the global Project3D and GlobalSettlements3D, not on
+        ''' the caller's arguments.
         ''' </summary>
-        Sub CalculateUtilityListForThread()
-            Dim i1 As Integer = iEX1
-            Dim i2 As Integer = iEX2
-
+        Sub CalculateUtilityListForThread(ByVal i1 As Integer, ByVal i2 As Integer)
             CalculateUtilList(Project3D.LineDisplacementResults, GlobalSettlements3D, Project3D, ndtmSETTL, i1, i2)
 
         End Sub
@@ -1221,10 +1218,7 @@ Module MOD_UtilityDamageCalculator
             Return True
         End Function
 
-        Sub CalculateUtilityListForThreadFEM3D()
-            Dim i1 As Integer = iEX1
-            Dim i2 As Integer = iEX2
-
+        Sub CalculateUtilityListForThreadFEM3D(ByVal i1 As Integer, ByVal i2 As Integer)
             CalculateUtilListFEM3D(Project3D.LineDisplacementResults, Project3D, i1, i2)
 
         End Sub
