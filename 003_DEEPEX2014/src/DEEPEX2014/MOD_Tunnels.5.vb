@@ -170,18 +170,12 @@ Partial Module MOD_Tunnels
             Dim IndMax As Integer = -1
             If StiffnessParam Is Nothing Then Return Nothing
             If StiffnessParam.Count = 0 Then Return Nothing
-            ' nfil holds positions in StiffnessParam, not stage numbers. Among them, the position
-            ' with the highest MyN is used below, so the result does not depend on list order.
-            Dim nfil As New List(Of Integer)
+            ' Among the entries at or before MyN, the one with the highest MyN is used, so the
+            ' result does not depend on list order.
             For i = 0 To StiffnessParam.Count - 1
-                If StiffnessParam(i).MyN <= MyN Then
-                    nfil.Add(i)
-                End If
-            Next
-            For Each k In nfil
-                If StiffnessParam(k).MyN > MyNmax Then
-                    MyNmax = StiffnessParam(k).MyN
-                    IndMax = k
+                If StiffnessParam(i).MyN <= MyN AndAlso StiffnessParam(i).MyN > MyNmax Then
+                    MyNmax = StiffnessParam(i).MyN
+                    IndMax = i
                 End If
             Next
             If IndMax >= 0 Then
