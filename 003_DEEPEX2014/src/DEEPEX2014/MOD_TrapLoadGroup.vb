@@ -121,23 +121,14 @@ Public Module MOD_TrapLoadGroup
                 ' the stage are factored together, never mixed. The factor is picked from the sign
                 ' of the load's own resultant, and the intensity keeps its own sign. Example:
                 ' sign +1, maxC 1.35 and Qxs 10 give 13.5.
-                If Math.Abs(s2) < Math.Abs(s1) Then
-                    Combinations(iL).Qxs(nstage) = Math.Abs(myLoads(iL).CalculateStageLoad(If(CDbl(myLoads(iL).ForceHor(nstage)) < 0, -1.0, 1.0), S, 1)) * myLoads(iL).Qxs(nstage)
-                    Combinations(iL).Qxf(nstage) = Math.Abs(myLoads(iL).CalculateStageLoad(If(CDbl(myLoads(iL).ForceHor(nstage)) < 0, -1.0, 1.0), S, 1)) * myLoads(iL).Qxf(nstage)
-                Else
-                    Combinations(iL).Qxs(nstage) = Math.Abs(myLoads(iL).CalculateStageLoad(If(CDbl(myLoads(iL).ForceHor(nstage)) < 0, -1.0, 1.0), S, -1)) * myLoads(iL).Qxs(nstage)
-                    Combinations(iL).Qxf(nstage) = Math.Abs(myLoads(iL).CalculateStageLoad(If(CDbl(myLoads(iL).ForceHor(nstage)) < 0, -1.0, 1.0), S, -1)) * myLoads(iL).Qxf(nstage)
-
-                End If
+                Dim fH As Double = Math.Abs(myLoads(iL).CalculateStageLoad(If(CDbl(myLoads(iL).ForceHor(nstage)) < 0, -1.0, 1.0), S, If(Math.Abs(s2) < Math.Abs(s1), 1, -1)))
+                Combinations(iL).Qxs(nstage) = fH * myLoads(iL).Qxs(nstage)
+                Combinations(iL).Qxf(nstage) = fH * myLoads(iL).Qxf(nstage)
                 ' The vertical intensities get the same treatment as the horizontal ones, using
                 ' the vertical totals f1 and f2 and the sign of ForceVer.
-                If Math.Abs(f2) < Math.Abs(f1) Then
-                    Combinations(iL).Qzs(nstage) = Math.Abs(myLoads(iL).CalculateStageLoad(If(CDbl(myLoads(iL).ForceVer(nstage)) < 0, -1.0, 1.0), S, 1)) * myLoads(iL).Qzs(nstage)
-                    Combinations(iL).Qzf(nstage) = Math.Abs(myLoads(iL).CalculateStageLoad(If(CDbl(myLoads(iL).ForceVer(nstage)) < 0, -1.0, 1.0), S, 1)) * myLoads(iL).Qzf(nstage)
-                Else
-                    Combinations(iL).Qzs(nstage) = Math.Abs(myLoads(iL).CalculateStageLoad(If(CDbl(myLoads(iL).ForceVer(nstage)) < 0, -1.0, 1.0), S, -1)) * myLoads(iL).Qzs(nstage)
-                    Combinations(iL).Qzf(nstage) = Math.Abs(myLoads(iL).CalculateStageLoad(If(CDbl(myLoads(iL).ForceVer(nstage)) < 0, -1.0, 1.0), S, -1)) * myLoads(iL).Qzf(nstage)
-                End If
+                Dim fV As Double = Math.Abs(myLoads(iL).CalculateStageLoad(If(CDbl(myLoads(iL).ForceVer(nstage)) < 0, -1.0, 1.0), S, If(Math.Abs(f2) < Math.Abs(f1), 1, -1)))
+                Combinations(iL).Qzs(nstage) = fV * myLoads(iL).Qzs(nstage)
+                Combinations(iL).Qzf(nstage) = fV * myLoads(iL).Qzf(nstage)
             Next
 
         End Sub
