@@ -1166,18 +1166,14 @@ NXT:
             If DoRound Then ReplacementCostPerUnitL = Math.Round(ReplacementCostPerUnitL, 2)
             ' Only X values are rescaled. VALS is keyed by category, which has no unit, and is
             ' left alone.
-            MultiplyX(ExcavationCost, Utemp)
-            ' Dpoint is a structure, so each point is copied out, scaled and stored back.
-            For iX As Integer = 0 To SizeCosts.Count - 1
-                Dim pt As Dpoint = SizeCosts(iX)
-                pt.X = Math.Round(pt.X * Utemp.D, 3)
-                SizeCosts(iX) = pt
-            Next
+            MultiplyX(ExcavationCost, Utemp.L)
+            MultiplyX(SizeCosts, Utemp.D)
         End Sub
-        Public Sub MultiplyX(ByRef l As List(Of Dpoint), ByRef U As UnitConversion)
+        Public Sub MultiplyX(ByRef l As List(Of Dpoint), ByVal m As Double)
+            ' Dpoint is a structure, so each point is copied out, scaled and stored back.
             For iX As Integer = 0 To l.Count - 1
                 Dim pt As Dpoint = l(iX)
-                pt.X = Math.Round(pt.X * U.L, 3)
+                pt.X = Math.Round(pt.X * m, 3)
                 l(iX) = pt
             Next
         End Sub
