@@ -536,22 +536,17 @@ Module MOD_TrainLoadCalculator
                 End If
             Next kk
 
-            ' allSCF holds two factors per soil code, in the order F_LV then F_LP. When the global
-            ' multiplier applies, F_DriveEarth is divided out of each. Example: F_LV 1.5 with
-            ' F_DriveEarth 1.25 gives 1.2.
+            ' allSCF holds each soil code's F_LV. When the global multiplier applies, F_DriveEarth
+            ' is divided out of it. Example: F_LV 1.5 with F_DriveEarth 1.25 gives 1.2.
             Dim allSCF As New List(Of Double)
-            Dim sf As Double
             For k = 0 To tempUserCode.Count - 1
 
                 Dim multfem As Double = 1.0
                 ' multfem stays 1.0 unless the code asks for a global multiplier, in which case
-                ' F_DriveEarth is divided out of both factors.
+                ' F_DriveEarth is divided out.
                 If tempUserCode(k).S(0).UseGlobalMultiplierInParatie Or tempUserCode(k).S(0).FEM_GlobalMultiplierMode > 0 Then multfem = tempUserCode(k).S(0).F_DriveEarth
 
-                sf = tempUserCode(k).S(0).F_LV / multfem
-                allSCF.Add(sf)
-                sf = tempUserCode(k).S(0).F_LP / multfem
-                allSCF.Add(sf)
+                allSCF.Add(tempUserCode(k).S(0).F_LV / multfem)
             Next k
 
             ' The output type follows the DistributeToBase flag: strips become DistributedLoadSoil
@@ -561,19 +556,15 @@ Module MOD_TrainLoadCalculator
                     ' tempUserCode holds one code per stage, so each stage takes its own F_LV,
                     ' once.
                     For k = 0 To tempUserCode.Count - 1
-                        SurcQ(i).MultiplyLoads(allSCF(2 * k), k)
+                        SurcQ(i).MultiplyLoads(allSCF(k), k)
                     Next
                     ' Each surcharge carries every stage written in the stage loop.
                     Loads.Add(New DistributedLoadSoil(SurcQ(i)))
                 Next
             Else
                 ' Line loads take each stage's F_LV as well.
-                Dim stageLV As New List(Of Double)
-                For k = 0 To tempUserCode.Count - 1
-                    stageLV.Add(allSCF(2 * k))
-                Next
                 For i = 0 To LineL.GetUpperBound(0)
-                    Loads.Add(New PointLoadSoil(LineL(i), stageLV))
+                    Loads.Add(New PointLoadSoil(LineL(i), allSCF))
                 Next
             End If
 
