@@ -554,7 +554,6 @@ Namespace DEEPEX2014
                         D1 = WSEC(WEL(ja).WallProperty(MyN)).S / MyW.S
                         ' Any exception, such as II + NS running past the last base node, is
                         ' passed on to the caller, so the base results below are not rescaled.
-                        Try
 
                             If OptionAdjustMoments Then
 
@@ -579,9 +578,6 @@ Namespace DEEPEX2014
                             End If
 
 
-                        Catch ex As Exception
-                            Throw
-                        End Try
                     End If
                 Next
 
