@@ -646,15 +646,11 @@ Partial Module MOD_Wales3D
                     If OptShowName Then
                         Dim Angle_MyWaler As Double = FindAnglefromX(NN1, NN2)
 
-                        Dim xm3 As Double = (NN1.X + NN2.X) / 2
-                        Dim ym3 As Double = (NN1.Y + NN2.Y) / 2
-                        Dim xc3 As Integer
-                        Dim yc3 As Integer
                         Dim sct_len = Node_DistancePlan(NN1, NN2) * MyG.ScaleX
-                        xc3 = CInt(Xo + (xm3 - MyG.Xmin) * MyG.ScaleX)
+                        Dim xc3 As Integer = CInt(Xo + ((NN1.X + NN2.X) / 2 - MyG.Xmin) * MyG.ScaleX)
                         ' Y is measured down from Ymax, and both axes use ScaleX so the plan keeps
                         ' its proportions.
-                        yc3 = CInt(Yo + (MyG.Ymax - ym3) * MyG.ScaleX)
+                        Dim yc3 As Integer = CInt(Yo + (MyG.Ymax - (NN1.Y + NN2.Y) / 2) * MyG.ScaleX)
 
                         Dim myAngle4 As Double = Angle_MyWaler - Math.PI
                         Dim mystring As String = Me.Name
