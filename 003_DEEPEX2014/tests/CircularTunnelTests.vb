@@ -20,33 +20,7 @@ Public Class CircularTunnelTests
 
     <Fact>
     Public Sub TunnelFromTheWizardGetsTheLiningHoopForcesOfItsGroundStresses()
-        ' The program's start (its folders, gmsh, units, codes) and File > New's project, as
-        ' FEM2DAnalysisTests makes them.
-        ModMain.VersionRelease = False
-        ParentDirectory = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..")) & "\"
-        Dim main = Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(DeepMainElegant))
-        Dim temp = IO.Path.Combine(IO.Path.GetTempPath(), "Tunnel" & Guid.NewGuid.ToString("N"))
-        IO.File.WriteAllText(ParentDirectory & "usertempfolder.txt", temp)
-        Try
-            ExamineTemporaryFileDirectory()
-        Finally
-            IO.File.Delete(ParentDirectory & "usertempfolder.txt")
-        End Try
-        SetDefaultWallTypeClasses()
-        SetNewUnitConversions(UnitConvert)
-        SetDefaultConcreteCodes()
-        Dim newProject As New Emit.DynamicMethod("NewProject", Nothing, {GetType(DeepMainElegant)}, GetType(DeepMainElegant), True)
-        Dim il = newProject.GetILGenerator()
-        il.Emit(Emit.OpCodes.Ldarg_0)
-        il.Emit(Emit.OpCodes.Ldsfld, GetType(MOD_3D_Project).GetField("Project3D"))
-        il.Emit(Emit.OpCodes.Ldflda, GetType(MOD_3D_Project.Project3D_Deep).GetField("DesignSections"))
-        il.Emit(Emit.OpCodes.Ldc_I4_1)
-        il.Emit(Emit.OpCodes.Ldc_I4_0)
-        il.Emit(Emit.OpCodes.Ldsflda, GetType(MOD_3D_Project).GetField("Project3D"))
-        il.Emit(Emit.OpCodes.Call, GetType(DeepMainElegant).GetMethod("CreateNewProject", BindingFlags.NonPublic Or BindingFlags.Instance))
-        il.Emit(Emit.OpCodes.Ret)
-        newProject.Invoke(Nothing, {main})
-        Dim DS = Project3D.DesignSections(0)
+        Dim DS = FEM2DAnalysisTests.NewProject("Tunnel")
 
         ' The tunnel wizard (the main window's tunnel wizard button): a TBM tunnel of radius 10 ft,
         ' centre at x 60, z -30, whose question "switch to the FEM?" is answered No, so the section

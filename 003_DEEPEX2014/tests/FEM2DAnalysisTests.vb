@@ -9,34 +9,30 @@ Imports DEEPEX2014
 Public Class FEM2DAnalysisTests
 
     ''' <summary>
-    ''' File > New's project (in metric units when metric, as the Units command converts it) with a
-    ''' second stage that digs the right side cut deep; the water stands at the cut, the wall is in
-    ''' from the first stage. setSoils sets the soils before the section is analysed with FEM.
+    ''' The program's start: its folder (the development layout: the program in <folder>\bin), its
+    ''' temporary folders (redirected to a fresh folder by usertempfolder.txt), gmsh copied to the
+    ''' temporary GMSH folder when copyGmsh, the unit conversions and default codes, then File >
+    ''' New's project with its default wall, soils and stages. Returns its design section.
     ''' </summary>
-    Private Function AnalyseNewProjectWithACut(metric As Boolean, cut As Double, setSoils As Action, Optional setStages As Action(Of MOD_DesignSectionClass.DesignSection) = Nothing) As MOD_DesignSectionClass.DesignSection
-        ' The program's start: its folder (the development layout: the program in <folder>\bin),
-        ' its temporary folders (redirected to a fresh folder by usertempfolder.txt), gmsh copied to
-        ' the temporary GMSH folder, the unit conversions and default codes, then File > New's
-        ' project with its default wall, soils and stages.
+    Friend Shared Function NewProject(folder As String, Optional copyGmsh As Boolean = False) As MOD_DesignSectionClass.DesignSection
         ModMain.VersionRelease = False
         ParentDirectory = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..")) & "\"
         Dim main = Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(DeepMainElegant))
-        Dim run = Sub(name As String, a As Object()) GetType(DeepMainElegant).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main, a)
-        Dim temp = IO.Path.Combine(IO.Path.GetTempPath(), "FEM2D" & Guid.NewGuid.ToString("N"))
+        Dim temp = IO.Path.Combine(IO.Path.GetTempPath(), folder & Guid.NewGuid.ToString("N"))
         IO.File.WriteAllText(ParentDirectory & "usertempfolder.txt", temp)
         Try
             ExamineTemporaryFileDirectory()
         Finally
             IO.File.Delete(ParentDirectory & "usertempfolder.txt")
         End Try
-        run("CopyApropriateGmshToTemp", {})
+        If copyGmsh Then GetType(DeepMainElegant).GetMethod("CopyApropriateGmshToTemp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(main, {})
         SetDefaultWallTypeClasses()
         SetNewUnitConversions(UnitConvert)
         SetDefaultConcreteCodes()
         ' CreateNewProject(Project3D.DesignSections, True, False, Project3D) as the start calls it: the
         ' array is handed over by reference (reflection's Invoke would hand over a copy).
-        Dim newProject As New Emit.DynamicMethod("NewProject", Nothing, {GetType(DeepMainElegant)}, GetType(DeepMainElegant), True)
-        Dim il = newProject.GetILGenerator()
+        Dim createNew As New Emit.DynamicMethod("NewProject", Nothing, {GetType(DeepMainElegant)}, GetType(DeepMainElegant), True)
+        Dim il = createNew.GetILGenerator()
         il.Emit(Emit.OpCodes.Ldarg_0)
         il.Emit(Emit.OpCodes.Ldsfld, GetType(MOD_3D_Project).GetField("Project3D"))
         il.Emit(Emit.OpCodes.Ldflda, GetType(MOD_3D_Project.Project3D_Deep).GetField("DesignSections"))
@@ -45,7 +41,17 @@ Public Class FEM2DAnalysisTests
         il.Emit(Emit.OpCodes.Ldsflda, GetType(MOD_3D_Project).GetField("Project3D"))
         il.Emit(Emit.OpCodes.Call, GetType(DeepMainElegant).GetMethod("CreateNewProject", BindingFlags.NonPublic Or BindingFlags.Instance))
         il.Emit(Emit.OpCodes.Ret)
-        newProject.Invoke(Nothing, {main})
+        createNew.Invoke(Nothing, {main})
+        Return Project3D.DesignSections(0)
+    End Function
+
+    ''' <summary>
+    ''' File > New's project (in metric units when metric, as the Units command converts it) with a
+    ''' second stage that digs the right side cut deep; the water stands at the cut, the wall is in
+    ''' from the first stage. setSoils sets the soils before the section is analysed with FEM.
+    ''' </summary>
+    Private Function AnalyseNewProjectWithACut(metric As Boolean, cut As Double, setSoils As Action, Optional setStages As Action(Of MOD_DesignSectionClass.DesignSection) = Nothing) As MOD_DesignSectionClass.DesignSection
+        NewProject("FEM2D", True)
         If metric Then
             ' the report module's first use opens Report Manager, which looks for its strings beside the test runner
             Dim closer = FormHandlersTests.CloseMessageBoxes()
