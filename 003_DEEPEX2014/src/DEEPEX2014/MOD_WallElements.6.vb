@@ -88,6 +88,10 @@ Partial Module MOD_WallElements
             ' saved value even when drawing throws, because the Catch swallows the error.
             DrawResultsSettings(eResults.GlobalShear).UseLine = SaveDraw
 
+            Mypen.Dispose()
+            STLBruh.Dispose()
+            STLBrushF.Dispose()
+
         End Sub
 
         Public Sub Draw_AxialForce(ByRef g As Graphics, MyN As Integer, ByRef MyWW As WallElement,
@@ -151,6 +155,11 @@ Partial Module MOD_WallElements
                                         False, MyGS, DecimalR, MyFont)
 
             End If
+
+            Mypen.Dispose()
+            STLBruh.Dispose()
+            STLBrushF.Dispose()
+            TVar.Dispose()
 
         End Sub
 
@@ -243,6 +252,9 @@ Partial Module MOD_WallElements
 
             End If
 
+            Mypen.Dispose()
+            STLBruh.Dispose()
+            STLBrushF.Dispose()
 
         End Sub
 
@@ -316,8 +328,12 @@ Partial Module MOD_WallElements
                         End If
 
                         ' The band colour comes from the I-end ratio, while the labelled maximum
-                        ' tracks the J-end ratio.
+                        ' tracks the larger of the I-end and J-end ratios.
                         If Show_MinMax = True Then
+                            If DBL1 > MaxValue Then
+                                MaxElv = MyWW.EL(i)
+                                MaxValue = DBL1
+                            End If
                             If DBL2 > MaxValue Then
                                 MaxElv = MyWW.EL(i)
                                 MaxValue = DBL2
@@ -348,8 +364,14 @@ Partial Module MOD_WallElements
                     Dim sometxt As String = Round(MaxValue, 3)
                     g.DrawString(sometxt, MyFont, STLBruh, StuffP2 + 5, StuffP4)
                 End If
+                gp.Dispose()
 
             End If
+
+            Mypen.Dispose()
+            STLBruh.Dispose()
+            STLBrushF.Dispose()
+            TVar.Dispose()
 
         End Sub
         Public Sub Draw_CombinedRatio(ByRef g As Graphics, MyN As Integer, ByRef MyWW As WallElement, MyG As GraphSetting,
@@ -416,8 +438,14 @@ Partial Module MOD_WallElements
                     Dim sometxt As String = Round(MaxValue, 3)
                     g.DrawString(sometxt, MyFont, STLBruh, StuffP2 + 5, StuffP4)
                 End If
+                gp.Dispose()
 
             End If
+
+            Mypen.Dispose()
+            STLBruh.Dispose()
+            STLBrushF.Dispose()
+            TVar.Dispose()
 
         End Sub
 
@@ -488,8 +516,14 @@ Partial Module MOD_WallElements
                     Dim sometxt As String = Round(MaxValue, 3)
                     g.DrawString(sometxt, MyFont, STLBruh, StuffP2 + 5, StuffP4)
                 End If
+                gp.Dispose()
 
             End If
+
+            Mypen.Dispose()
+            STLBruh.Dispose()
+            STLBrushF.Dispose()
+            TVar.Dispose()
 
         End Sub
 
