@@ -50,6 +50,7 @@ Partial Module MOD_WallElements
             Dim R As Integer
             Dim S As String
             Dim BRUSH1 As New SolidBrush(System.Drawing.Color.Black)
+            BRUSH1.Dispose()
             Dim DivF As Double = 1
             Dim UnitUlF As String = MyInfo.UnitL
             Dim UnitF As String = MyInfo.UnitF
@@ -551,11 +552,11 @@ Partial Module MOD_WallElements
             ElXstageMax = -1
 
             '######################################################################
+            '......................initiate empty   boxes
+            For JX = 0 To 10
+                S(iX, JX) = "N/A"
+            Next JX
             For ElX = 0 To MyW.IsActive.GetUpperBound(0)  ' for each stage ElX
-                '......................initiate empty   boxes
-                For JX = 0 To 10
-                    S(iX, JX) = "N/A"
-                Next JX
                 If MyW.IsActive(ElX) = False Then Continue For
                 If MyW.Shear_ReinforcementIsChecked(ElX) = False Then Continue For
 
@@ -578,7 +579,7 @@ Partial Module MOD_WallElements
                 ' ElXstageMax starts at -1 and counts the stages that pass spacing. Details are
                 ' written for the first passing stage and, once any stage fails, for every later
                 ' stage, because A never returns to True. Otherwise the four detail columns are
-                ' skipped and keep "N/A".
+                ' skipped and keep what an earlier stage wrote.
                 If ElXstageMax <= 0 Or A = False Then
                     ' Numbers go into String variables by implicit conversion, so the decimal
                     ' separator follows the current culture.
@@ -642,9 +643,7 @@ Partial Module MOD_WallElements
                     If MyW.Shear_MeetsMinSize(ElX) = True Then
                         S2 = "OK: Meets min size req."
                         'write the actual values
-                        If ElXstageMin <= 0 Then
-                            S3 = Math.Round(WSEC(MyW.WallProperty(ElX)).Diaphragm(0).Rv.D, 5) & "/ " & Math.Round(MyW.Shear_MinSize(ElX), 5)
-                        End If
+                        S3 = Math.Round(WSEC(MyW.WallProperty(ElX)).Diaphragm(0).Rv.D, 5) & "/ " & Math.Round(MyW.Shear_MinSize(ElX), 5)
                     Else
                         S2 = "Warning: Does not meet min size req."
                         B = False
