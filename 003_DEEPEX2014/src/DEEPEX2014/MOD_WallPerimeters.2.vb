@@ -361,9 +361,9 @@ Partial Module MOD_WallPerimeters
         Public Function ReturnWallSegmentWallSectionIndex(ByRef W1 As WallSegment, ByRef DS() As DesignSection) As Integer
             ReturnWallSegmentWallSectionIndex = W1.WallSectionIndex
             If W1.DoNotLinkToDesignSection = True Then Exit Function
-            DS(DS_Index).MyWallIndex(W_Index) ' THE DESIGN SECTION ASSOCIATED WITH THE WALL PERIMETER
+            ReturnWallSegmentWallSectionIndex = DS(DS_Index).MyWallIndex(W_Index) ' THE DESIGN SECTION ASSOCIATED WITH THE WALL PERIMETER
 
-            ' Without a custom section the result stays W1.WallSectionIndex.
+            ' Without a custom section the result stays the perimeter's wall section.
             If W1.UseCustomDS Then
                 ReturnWallSegmentWallSectionIndex = DS(W1.DSindex).MyWallIndex(W1.WallIndex)
             End If
@@ -481,10 +481,10 @@ Partial Module MOD_WallPerimeters
                 Next
                 'CLOSED PERIMETER ADD LAST SEGMENT
                 If OptClose Then
-                    AddNewSegment()
                     If PER.N1(iPT1) = PER.N1(iPT2) Then
                         'DO NOT ADD 
                     Else
+                        AddNewSegment()
                         ' When the range starts at the last point or ends at point 0, the closing
                         ' segment runs iPT1 to iPT2. Otherwise it runs iPT2 back to iPT1. Here it
                         ' is named by list position.
