@@ -138,7 +138,7 @@ Partial Module MOD_WallPerimeters
                 u = e.IndexOf("#ENDWALLSEGDX" & vbCrLf, n)
                 v = e.Substring(n, u - n)
                 Me.UpdateSegmentDxFromXMLstring(v, False, P3)
-                n = u + 14
+                n = u + 15
             End If
         End Sub
         ''' <summary>
