@@ -43,9 +43,10 @@ Partial Module MOD_WallPerimeters
                 ' line from the band drawn in DrawPlan_FromItems.
                 Me.SetDetectionPath(X1, Y1, X2, Y2, Theta, -SET_Back, MyG, Xo, Yo)
 
-                Dim myPen As New Pen(Color.DarkGray)
-                myPen.DashStyle = Drawing2D.DashStyle.DashDot
-                g.DrawPath(myPen, Me.MyDetect.GRP)
+                Using myPen As New Pen(Color.DarkGray)
+                    myPen.DashStyle = Drawing2D.DashStyle.DashDot
+                    g.DrawPath(myPen, Me.MyDetect.GRP)
+                End Using
             Catch ex As Exception
 
             End Try
@@ -190,6 +191,7 @@ Partial Module MOD_WallPerimeters
             CXP2 = Xo + MyG.ScaleX * (((X2 + C_OFF * Math.Sin(ThetaRAD))) - MyG.Xmin)
             CYP2 = Yo + MyG.ScaleY * (MyG.Ymax - (Y2) + C_OFF * Math.Cos(ThetaRAD))
 
+            If MyDetect.GRP IsNot Nothing Then MyDetect.GRP.Dispose()
             MyDetect.GRP = New Drawing2D.GraphicsPath
 
             MyDetect.GRP.AddLine(xpStart, YpStart, XpEnd, ypEnd)
@@ -292,7 +294,7 @@ Partial Module MOD_WallPerimeters
             Me.Items.ItemList.Clear()
             For i = ElementStart To ElementEND
                 Dim itm As WallItemDx = New WallItemDx()
-                itm.Name = Me.Name & "_" & ElementStart
+                itm.Name = Me.Name & "_" & i
                 itm.SectionTag = Project3D.WallSections(WallSectionIndex).Tag
                 ' The position is the distance along the segment from the start point, which the
                 ' ItemList transform carries.
@@ -594,6 +596,7 @@ Partial Module MOD_WallPerimeters
                 P3.InitializeFromProject()
                 relpositions = P3.DxLinkWrap.GetSegmentReferencePoints(Me.Tag, Nothing, False, EL, False)
             End If
+            If relpositions Is Nothing Then relpositions = New List(Of Vertex)()
             If OffsetForPileCenter Then
                 If relpositions IsNot Nothing Then
                     Dim WallSection = Me.GetSegmentDx(P3)
@@ -631,10 +634,10 @@ Partial Module MOD_WallPerimeters
             Dim WallLength As Double = Mod_Math.Node_DistancePlan(Vs, Ve)
             ' The end checks use local X, after any pile-centre shift and before rotation. The
             ' start needs an exact 0, while the end matches the plan length to 3 decimals.
-            If relpositions(0).X = 0 Then
+            If relpositions.Count > 0 AndAlso relpositions(0).X = 0 Then
                 StartWallItemPresent = True
             End If
-            If Math.Round(relpositions(relpositions.Count - 1).X, 3) = Math.Round(WallLength, 3) Then
+            If relpositions.Count > 0 AndAlso Math.Round(relpositions(relpositions.Count - 1).X, 3) = Math.Round(WallLength, 3) Then
                 EndWallitempresent = True
             End If
             ' Rotation is about the local origin, which is the start point, before translating to
