@@ -46,15 +46,16 @@ Partial Module MOD_WallPerimeters
 
             End If
 
+            If DXseg Is Nothing Then DXseg = New List(Of DeepExLink.Vertex)
             Dim IsStartVertex As Boolean = False
             ' An item at x = 0 coincides with the start vertex, so the start vertex is not
             ' inserted later.
-            If DXseg(0).x = 0 Then IsStartVertex = True
+            If DXseg.Count > 0 AndAlso DXseg(0).x = 0 Then IsStartVertex = True
             Dim IsEndVErtex As Boolean = False
             Dim WallLength As Double = Node_DistancePlan(V_Start, V_End)
             ' Both values are rounded to 3 decimals so round-off in x still counts as the end. For
             ' example, 12.0004 and 12.0 both give 12.000.
-            If Math.Round(DXseg(DXseg.Count - 1).x, 3) = Math.Round(WallLength, 3) Then IsEndVErtex = True
+            If DXseg.Count > 0 AndAlso Math.Round(DXseg(DXseg.Count - 1).x, 3) = Math.Round(WallLength, 3) Then IsEndVErtex = True
 
             'should be a forward facing section and so < 180 degrees to the horizontal
             Dim MyItemlist As New List(Of NODE)
@@ -66,9 +67,11 @@ Partial Module MOD_WallPerimeters
 
             ' This edits the vertices in DXseg in place, lifting them by the segment's transform
             ' z.
-            For Each v In DXseg
-                v.z += MyDx.Transform.Position.z
-            Next
+            If Not MyDx Is Nothing Then
+                For Each v In DXseg
+                    v.z += MyDx.Transform.Position.z
+                Next
+            End If
 
             'find a working MyH from baseElement........
 
@@ -209,13 +212,13 @@ Partial Module MOD_WallPerimeters
                 DXseg = P3.DxLinkWrap.GetSegmentReferencePoints(Tag, Nothing, False, StartZwall, False)
             End If
 
+            outP.Z = StartZwall
             For i As Integer = 0 To wx.ItemList.Count - 1
                 If wx.ItemList(i).Tag = wl.Tag Then
                     outP.Z = StartZwall + DXseg(i).z
                     Exit For
                 End If
             Next
-            outP.Z = StartZwall
 
             Return outP
         End Function
@@ -274,8 +277,9 @@ Partial Module MOD_WallPerimeters
                 For I = 0 To MyLIst.Count - 1
                     Dim BBL As New MOD_BracingLine3D.BracingLine3D
                     ' One line per support at this wall, placed at the support's elevation.
-                    ' Passing the support index links a wale loading pattern.
-                    BBL = SetBracingLineBasic(DS.Supports(MyLIst(I)).Z, NN, NV, MyLIst(I))
+                    ' The support index links a wale loading pattern to this segment's design section.
+                    BBL = SetBracingLineBasic(DS.Supports(MyLIst(I)).Z, NN, NV, -1)
+                    BBL.SetWaleLoadingPatternFromOne(GetDSindex(WP), MyLIst(I), GetStartVertexDX(NN, NV), GetEndVertexDX(NN, NV), True)
                     ' Levels are numbered from 1 in list order and the elevation is rounded to 3
                     ' decimals. For example, the second support at -3.4567 gives "LEVEL 2: Elev.
                     ' -3.457".
