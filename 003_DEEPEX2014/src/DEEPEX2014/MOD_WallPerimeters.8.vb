@@ -208,7 +208,7 @@ Partial Module MOD_WallPerimeters
                 o.Top = UseDefSize
             End If
             o.UseMainWallSection = True
-            If ActivationStage >= 0 Then Me.StageManager.ActivateFromStage(ActivationStage)
+            If ActivationStage >= 0 Then o.StageManager.ActivateFromStage(ActivationStage)
             o.Name = "WTOP" & SEGS.Count + 1
             ' Section settings are copied from the last element added to SEGS, which is not always
             ' the one the new element touches.
@@ -246,7 +246,7 @@ Partial Module MOD_WallPerimeters
                 o.Bottom = UseDefBottomSize
             End If
             o.UseMainWallSection = True
-            If ActivationStage >= 0 Then Me.StageManager.ActivateFromStage(ActivationStage)
+            If ActivationStage >= 0 Then o.StageManager.ActivateFromStage(ActivationStage)
             o.Name = "WBOT" & SEGS.Count + 1
             If SEGS.Count > 0 Then
                 o.WallSectionTag = SEGS(SEGS.Count - 1).WallSectionTag
