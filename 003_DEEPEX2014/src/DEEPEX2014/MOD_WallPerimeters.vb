@@ -76,6 +76,7 @@ Partial Public Module MOD_WallPerimeters
         ' The result is built from region scan rectangles, so it is a stack of axis-aligned
         ' rectangles, not the original outline.
         R.AddRectangles(MyRG.GetRegionScans(New Drawing2D.Matrix))
+        MyRG.Dispose()
 
         R.CloseAllFigures()
 
@@ -265,6 +266,7 @@ Partial Public Module MOD_WallPerimeters
                     '17.08 (ex 7.01) 
                     If SEGS(i).UseCustomDS Then
 
+                        GPPERIMETER.Dispose()
                         GPPERIMETER = New GraphicsPath
                         NL = SEGS(i).WallIndex
                         If SEGS(i).DoNotLinkToDesignSection = True Then
@@ -291,6 +293,7 @@ Partial Public Module MOD_WallPerimeters
 
                     Else
 
+                        GPPERIMETER.Dispose()
                         GPPERIMETER = New GraphicsPath
                         If SEGS(i).DoNotLinkToDesignSection = True Then
                             iWS = SEGS(i).WallSectionIndex
@@ -456,6 +459,11 @@ Partial Public Module MOD_WallPerimeters
                 End If
 
             Next i
+
+            MyB.Dispose()
+            MyP.Dispose()
+            GPPERIMETER.Dispose()
+            GPCUTTER.Dispose()
 
         End Sub
 
