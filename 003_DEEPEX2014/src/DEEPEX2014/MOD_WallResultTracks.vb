@@ -1004,9 +1004,9 @@ Module MOD_WallResultTracks
 					iSel = EQ.Return_IndexAtPixelY(MyY)
 					If iSel >= 0 Then
 						DrawCrossHair(g, EQ.Xpixel(iSel), EQ.Ypixel(iSel), S, Pens.Black)
-						' Earthquake values are formatted with the displacement rounding RoundDX
-						' and unit UnitD, the same as DX.
-						Str = Math.Round(EQ.TrackVal(iSel), DS.ProjectInfo.RoundDX) & DS.ProjectInfo.UnitD
+						' Earthquake values are formatted with the stress rounding RoundF and
+						' unit UnitS, the same as Q.
+						Str = Math.Round(EQ.TrackVal(iSel), DS.ProjectInfo.RoundF) & DS.ProjectInfo.UnitS
 						DrawAllignedVal(g, EQ.Xpixel(iSel), EQ.Ypixel(iSel), S, Str, EQ.TrackVal(iSel), MyFontSmall)
 					End If
 				End If
@@ -1452,21 +1452,25 @@ Module MOD_WallResultTracks
 			If UL.MyDetect.IsSelected <> UL.InitStateDetect Then Return True
 			If UR.MyDetect.IsSelected <> UR.InitStateDetect Then Return True
 			If Q.MyDetect.IsSelected <> Q.InitStateDetect Then Return True
-			If EQ.MyDetect.IsSelected <> Q.InitStateDetect Then Return True
+			If EQ.MyDetect.IsSelected <> EQ.InitStateDetect Then Return True
 			If SVEL.MyDetect.IsSelected <> SVEL.InitStateDetect Then Return True
 			If SVER.MyDetect.IsSelected <> SVER.InitStateDetect Then Return True
 			If SVTL.MyDetect.IsSelected <> SVTL.InitStateDetect Then Return True
 			If SVTR.MyDetect.IsSelected <> SVTR.InitStateDetect Then Return True
 			If P.MyDetect.IsSelected <> P.InitStateDetect Then Return True
-			If QNET.MyDetect.IsSelected <> QNET.MyDetect.IsSelected Then Return True
-			If WNET.MyDetect.IsSelected <> WNET.MyDetect.IsSelected Then Return True
-			If IHYDL.MyDetect.IsSelected <> IHYDL.MyDetect.IsSelected Then Return True
-			If IHYDR.MyDetect.IsSelected <> IHYDR.MyDetect.IsSelected Then Return True
-			If RATC.MyDetect.IsSelected <> RATC.MyDetect.IsSelected Then Return True
-			If RATM.MyDetect.IsSelected <> RATM.MyDetect.IsSelected Then Return True
-			If RATV.MyDetect.IsSelected <> RATV.MyDetect.IsSelected Then Return True
-			If HOOP.MyDetect.IsSelected <> HOOP.MyDetect.IsSelected Then Return True
-			If TOTAPP.MyDetect.IsSelected <> TOTAPP.MyDetect.IsSelected Then Return True
+			If QNET.MyDetect.IsSelected <> QNET.InitStateDetect Then Return True
+			If WNET.MyDetect.IsSelected <> WNET.InitStateDetect Then Return True
+			If IHYDL.MyDetect.IsSelected <> IHYDL.InitStateDetect Then Return True
+			If IHYDR.MyDetect.IsSelected <> IHYDR.InitStateDetect Then Return True
+			If RATC.MyDetect.IsSelected <> RATC.InitStateDetect Then Return True
+			If RATM.MyDetect.IsSelected <> RATM.InitStateDetect Then Return True
+			If RATV.MyDetect.IsSelected <> RATV.InitStateDetect Then Return True
+			If HOOP.MyDetect.IsSelected <> HOOP.InitStateDetect Then Return True
+			If SU_AL.MyDetect.IsSelected <> SU_AL.InitStateDetect Then Return True
+			If SU_AR.MyDetect.IsSelected <> SU_AR.InitStateDetect Then Return True
+			If SU_PL.MyDetect.IsSelected <> SU_PL.InitStateDetect Then Return True
+			If SU_PR.MyDetect.IsSelected <> SU_PR.InitStateDetect Then Return True
+			If TOTAPP.MyDetect.IsSelected <> TOTAPP.InitStateDetect Then Return True
 
 
 		End Function
