@@ -578,8 +578,8 @@ Public Module MOD_WallResults
                 If OptSetUltimate Then FSsf = DS.Stages(ist).FS_STR_Wall
 
                 For iEL As Integer = 0 To nd
-                    Vshear(iEL) = Math.Max(Vshear(iEL), Math.Abs(RES.VI(iEL, ist)))
-                    Vshear(iEL) = Math.Max(Vshear(iEL), Math.Abs(RES.VJ(iEL, ist)))
+                    Vshear(iEL) = Math.Max(Vshear(iEL), Math.Abs(RES.VI(iEL, ist)) * FSsf)
+                    Vshear(iEL) = Math.Max(Vshear(iEL), Math.Abs(RES.VJ(iEL, ist)) * FSsf)
                 Next
             Next
 
@@ -1455,7 +1455,7 @@ Public Module MOD_WallResults
             For i = 0 To RES.EL.GetUpperBound(0) - 1 'EL(0) is the surface elevation
                 xi = uWaveL(i, MyN) + uFlowL(i, MyN)
                 xj = uWaveL(i + 1, MyN) + uFlowL(i + 1, MyN)
-                F2 += (xi + xj) * (RES.EL(i) - RES.EL(i + 1))
+                F2 += 0.5 * (xi + xj) * (RES.EL(i) - RES.EL(i + 1))
                 F3 += xi * (RES.EL(i) - RES.EL(i + 1)) * (0.5 * (RES.EL(i) - RES.EL(i + 1)) + RES.EL(i + 1) - WavePoint) +
                     0.5 * (xj - xi) * (RES.EL(i) - RES.EL(i + 1)) * ((2 * (RES.EL(i) - RES.EL(i + 1)) / 3) + RES.EL(i + 1) - WavePoint)
             Next
@@ -1482,7 +1482,7 @@ Public Module MOD_WallResults
                         TotalStressAtNode += SpLI(i).Sa(MyN)
                 End Select
             Else
-                TotalStressAtNode += EQJ(i + 1, MyN) + EQJw(i, MyN) + QpresJ(i, MyN)
+                TotalStressAtNode += EQJ(i, MyN) + EQJw(i, MyN) + QpresJ(i, MyN)
                 Select Case SOIL_PRESSURE_TYPE
                     Case -1
                     Case 1
@@ -1512,7 +1512,7 @@ Public Module MOD_WallResults
             For i = 0 To RES.EL.GetUpperBound(0) - 1 'EL(0) is the surface elevation
                 xi = TotalStressAtNode(i, MyN, False, IncludeWaveB, SOIL_PRESSURE_TYPE) 'I column i stress left
                 xj = TotalStressAtNode(i + 1, MyN, True, IncludeWaveB, SOIL_PRESSURE_TYPE)
-                F2 += (xi + xj) * (RES.EL(i) - RES.EL(i + 1))
+                F2 += 0.5 * (xi + xj) * (RES.EL(i) - RES.EL(i + 1))
                 F3 += xi * (RES.EL(i) - RES.EL(i + 1)) * (0.5 * (RES.EL(i) - RES.EL(i + 1)) + RES.EL(i + 1) - WPoint) +
                     0.5 * (xj - xi) * (RES.EL(i) - RES.EL(i + 1)) * ((2 * (RES.EL(i) - RES.EL(i + 1)) / 3) + RES.EL(i + 1) - WPoint)
             Next
