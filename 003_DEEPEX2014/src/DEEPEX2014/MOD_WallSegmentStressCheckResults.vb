@@ -299,7 +299,7 @@ Public Module MOD_WallSegmentStressCheckResults
                             For xx = 0 To XX1 Step SS
                                 Dim wr = New WallBeamResults
                                 Dim pN = New NODE(False)
-                                Find_NodeBetweenNodes(PS, PE, SegDist, pN, False)
+                                Find_NodeBetweenNodes(PS, PE, xx, pN, False)
                                 wr.X = pN.X
                                 wr.Y = pN.Y
                                 ' Top and length are interpolated linearly along the segment at
@@ -448,6 +448,7 @@ Public Module MOD_WallSegmentStressCheckResults
                                     CalculateCapacitiesForWallSegmentResults(y, P3, x.WallPerimeterIndex, NST)
                                 Catch ex As Exception
                                     log.Add(ex.ToString)
+                                    Throw
                                 End Try
                             End If
                         Next
