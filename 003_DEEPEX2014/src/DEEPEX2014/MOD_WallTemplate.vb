@@ -872,6 +872,8 @@ Public Module MOD_WallTemplate
 
       If DoCopyResults = True Then
         Try
+          N = M.GetUpperBound(0)
+          nDiv = M.GetUpperBound(1)
           W2.RedimResults(nDiv, N)
           For ia = 0 To N
             W2.EL(ia) = EL(ia)
@@ -1295,11 +1297,11 @@ Public Module MOD_WallTemplate
           'repair Vi nans
           If Double.IsNaN(QLeft) = True Then
             QLeft = 0
-            VI(ia, st) = 0
+            If Double.IsNaN(VI(ia, st)) Then VI(ia, st) = 0
           End If
           If Double.IsNaN(QRight) = True Then
             QRight = 0
-            VI(ia, st) = 0
+            If Double.IsNaN(VJ(ia, st)) Then VJ(ia, st) = 0
           End If
 
           VresLeft = VultL(ia, st)
@@ -1366,8 +1368,8 @@ Public Module MOD_WallTemplate
       End If
 
       'If VsR is zero then set cap to last value found because this will be the largest stress for computing worst case after diving by 0
-      If VsrRight = 0 Then VresRight_Global = VresRight
-      If VsrLeft = 0 Then VresLeft_Global = VresLeft
+      If ST_VsrRight_Global = 0 Then VresRight_Global = VresRight
+      If ST_VsrLeft_Global = 0 Then VresLeft_Global = VresLeft
 
       VcapCritL = VresLeft_Global
       VcapCritR = VresRight_Global
@@ -1397,12 +1399,12 @@ Public Module MOD_WallTemplate
                 MminST_YY(st) = MYY(ia, st)
               End If
 
-              ' The per-stage YY shear extremes are taken from VI and VJ, which must be at least
+              ' The per-stage YY shear extremes are taken from VYI and VYJ, which must be at least
               ' as long as MYY in the node dimension.
-              VmaxST_YY(st) = Math.Max(VI(ia, st), VmaxST_YY(st))
-              VmaxST_YY(st) = Math.Max(VJ(ia, st), VmaxST_YY(st))
-              VminST_YY(st) = Math.Min(VI(ia, st), VminST_YY(st))
-              VminST_YY(st) = Math.Min(VJ(ia, st), VminST_YY(st))
+              VmaxST_YY(st) = Math.Max(VYI(ia, st), VmaxST_YY(st))
+              VmaxST_YY(st) = Math.Max(VYJ(ia, st), VmaxST_YY(st))
+              VminST_YY(st) = Math.Min(VYI(ia, st), VminST_YY(st))
+              VminST_YY(st) = Math.Min(VYJ(ia, st), VminST_YY(st))
 
             Next ia
           Next st
