@@ -1619,10 +1619,10 @@ Public Class WallTypeClass
     Sub PassSettingsToWall(ByRef W As Wall, ByRef MyI As ProjectInformation)
         W.WallType = Me.WallType
         W.PileType = Me.PileType
-        ' UseReinforcement follows UsesRebarMAT, not IsReinforcedConcrete. The soil mix entries
-        ' set IsReinforcedConcrete but not UsesRebarMAT, so they give a wall without
-        ' reinforcement, and the W.W step below is skipped for them.
-        W.UseReinforcement = UsesRebarMAT
+        ' UseReinforcement is True when either UsesRebarMAT or IsReinforcedConcrete is set, so the
+        ' soil mix entries, which set only IsReinforcedConcrete, also give a wall with
+        ' reinforcement and take the W.W step below.
+        W.UseReinforcement = UsesRebarMAT Or IsReinforcedConcrete
         W.UsePlainConcrete = IsPlainConcrete
         W.HasReinforcedSecondaryPile = HasSecondaryPile
         ' Cleared before the Select so that NoSteelBeam and the single beam types all end up
@@ -1736,7 +1736,7 @@ Public Class WallTypeClass
         Select Case MyW.WallType
             Case IsSoldierPileWall
                 ' The soil mix results need UseReinforcement and UsePlainConcrete both True.
-                ' PassSettingsToWall sets UseReinforcement from UsesRebarMAT.
+                ' PassSettingsToWall sets UseReinforcement from UsesRebarMAT or IsReinforcedConcrete.
                 If MyW.UseReinforcement Then
                     'Has Reinforcement
                     If MyW.UsePlainConcrete = False Then
