@@ -126,6 +126,11 @@ Partial Module MOD_Walls
             Call GetSheetPileFromDatabase(sheetname(BestCaseIndex), SHX, MyI.UnitSystem, True, -1)
 
             Call Transfer_Sheet_To_Beam(SHX, MySB, MyW.Esteel, MyW.FySteel, MyU, MyW.S)
+            If TlossCalc > 0 And TlossCalc < SHX.Tf Then
+                'correct MySB with corrosion
+                Dim iCorr As New SheetPileCorrosion
+                iCorr.AdjustBeamProperties(MySB, SHX.Tf - TlossCalc, SHX.Tf, D, MyI)
+            End If
 
             ' Re-running the analysis leaves MyB and MyResult holding the chosen section's results
             ' instead of the last one tried in the loop.
@@ -178,7 +183,7 @@ Partial Module MOD_Walls
         ReDim myratio(n)
         ReDim AcceptableSheets(n)
         n = n - 1
-        sa = n
+        sa = n + 1
         If KeepSameMan = False Or Mymanu = "N/A" Then
             For i = 0 To sa
                 Dim iSHEET As New SheetPile
@@ -249,6 +254,11 @@ Partial Module MOD_Walls
             Dim iSHEET As New SheetPile
             iSHEET = SHEETS(BestCaseIndex)
             Call Transfer_Sheet_To_Beam(iSHEET, MySB, MyW.Esteel, MyW.FySteel, MyU, MyW.S)
+            If TlossCalc > 0 And TlossCalc < iSHEET.Tf Then
+                'correct MySB with corrosion
+                Dim iCorr As New SheetPileCorrosion
+                iCorr.AdjustBeamProperties(MySB, iSHEET.Tf - TlossCalc, iSHEET.Tf, D, MyI)
+            End If
             Call MyBeamCalc.Analyze_SteelBeamComb(MySB, MyL, MyB, MyResult, MyC, MyU, MyW.SteelMatIndex, False, D, MyI, Nothing)
             ' Returns the entry from SHEETS itself, not a section rebuilt from the database.
             MySH = iSHEET
@@ -324,6 +334,7 @@ Partial Module MOD_Walls
                 diagonalSizeLimitsInches.Add(DiagonalSizeLimits(i) * MyI.ConvLD)
             Next
         End If
+        ' The list fills BW with the depths and Bd with the weights (BM_D, BM_W).
         Call UpdateBeamListFromDataBase_ARRAY(Bname, BW, Bd, BA, kBtype, MyStandard, ReadMetricSteelMemberDatabase, BeamType, MyU, ReadCanadianSteelMemberDatabase, diagonalSizeLimitsInches)
 
         Dim nAnsM As Integer = Bname.GetUpperBound(0)
@@ -355,6 +366,8 @@ Partial Module MOD_Walls
                     ListOfBeams.Add(NextBeam)
                 Next
             Else
+                L_Bound = MyS.D - Dminus
+                U_Bound = MyS.D + Dplus
                 For i = 0 To nAnsM
                     Dim NextBeam As New SteelBeam
                     Call GetSteelBeamFromDataBaseNew(Bname(i), NextBeam, ReadMetricSteelMemberDatabase, MyU, False)
@@ -413,9 +426,9 @@ Partial Module MOD_Walls
         If DS.ProjectInfo.UnitSystem > 1 Then
             Dim MyI As Integer = 1
             Dim Uconv As UnitConversion = DetermineUnitConvertor(MyI, DS.ProjectInfo.UnitSystem)
-            For Each Dim1 In ListOfSizes
-                Dim1 = Dim1 * Uconv.Dx 'convert to user unit setting
-                Dim1 = Round(Dim1, Uconv.rDx)
+            For i As Integer = 0 To ListOfSizes.Count - 1
+                Dim1 = ListOfSizes(i) * Uconv.Dx 'convert to user unit setting
+                ListOfSizes(i) = Round(Dim1, Uconv.rDx)
             Next
         End If
         'establish load conditions
@@ -453,8 +466,8 @@ Partial Module MOD_Walls
         MyL = New BeamLoad
 
         Dim MyT As Double = MyW.Sheet.Tf
-        ' On equal stress checks the right side governs.
-        If MyBeamCheck2.StressCheck >= MyBeamCheck1.StressCheck Then
+        ' On equal moments the right side governs.
+        If MyLoad2.Mx >= MyLoad1.Mx Then
             MyC = MyBeamCheck2
             MyL = MyLoad2
             iCrit = iCritR
@@ -517,7 +530,7 @@ Partial Module MOD_Walls
                 ' ListOfSizes.
                 ListOfSizes_INT(LimitUpper) = i
                 ListOfSizes_DBL(LimitUpper) = (ListOfSizes(i) * DS.ProjectInfo.ConvLD)
-                ListOfSizes_STR(LimitUpper) = CStr(ListOfSizes(i)) & CStr(DS.ProjectInfo.ConvLD) & ", Stress check= " & CStr(Math.Round(ListOfratios(i), 3))
+                ListOfSizes_STR(LimitUpper) = CStr(ListOfSizes(i) * DS.ProjectInfo.ConvLD) & ", Stress check= " & CStr(Math.Round(ListOfratios(i), 3))
                 Try
                     If CurSize <= Dim1 Then
                         Dim1 = CurSize
