@@ -20,8 +20,8 @@ Partial Module MOD_Walls
     Sub WallToString(ByRef e As String, ByRef W As Wall, ByRef DIVS As String, ByRef MyVER As Double, ByRef Wi As WallInstance, ByRef ST As List(Of MOD_StageClass.Stage))
         If W.Name Is Nothing Then W.Name = " "
         Dim I As Integer, NB As Integer
-        ' Both values are read before the downgrade below. So the type written at 35 and the class
-        ' written at 131 keep the caller's numbers, not the remapped ones.
+        ' Both values are read here and updated by the downgrade below. So the type and class
+        ' written later match the remapped ones.
         Dim WType_Select As Integer = W.WallType
         Dim Wtypeclass_Select As Integer = W.WallTypeClassIndex
         Dim SPs As SheetPile = W.Sheet
@@ -31,6 +31,8 @@ Partial Module MOD_Walls
             W.WallType = 1
             W.WallTypeClassIndex = 7
             SPs = W.CombinedSheet
+            WType_Select = W.WallType
+            Wtypeclass_Select = W.WallTypeClassIndex
         End If
         e &= W.Name & vbNewLine
         e &= Wi.X & DIVS & Wi.Top & DIVS & W.Econc & DIVS & W.Esteel & DIVS
@@ -44,9 +46,9 @@ Partial Module MOD_Walls
         ' Up to 8.136 the format holds exactly one slab with no count line.
         If MyVER <= 8.136 Then
             Try
-                ' ReDim without Preserve drops any extra slabs and sections on W itself. The
+                ' ReDim drops any extra slabs and sections on W itself. The
                 ' section length is fixed at 10.
-                ReDim W.Diaphragm(0)
+                ReDim Preserve W.Diaphragm(0)
                 ReDim W.Lslabsection(0)
                 W.Lslabsection(0) = 10.0#
                 ' A blank name becomes a single space so its line is never empty.
@@ -74,7 +76,7 @@ Partial Module MOD_Walls
                     If W.Diaphragm(I).Name = "" Then W.Diaphragm(I).Name = " "
                     SlabToString(e, W.Diaphragm(I), DIVS, MyVER)
                 Catch ex As Exception
-                    ReDim Preserve W.Diaphragm(0)
+                    ReDim Preserve W.Diaphragm(NB)
                     W.Diaphragm(I).Name = " "
                     W.Diaphragm(I).E = W.Econc
                     W.Diaphragm(I).Fy = W.FyRebar
