@@ -365,11 +365,11 @@ Partial Module MOD_Walls
         If FRdeg <= 15.0# Then Kf = 0.44
         ' The slenderness length is the diameter, 2r, scaled by ConvLD.
         klr = 2 * r * MyI.ConvLD
-        klr1 = rx / Kf * Math.Sqrt(24 * E / fy)
+        klr1 = rx / Kf * Math.Sqrt(24 * E / Fu)
         ' Below klr1 the parabolic formula applies; at or above it, the elastic 12E/(Kf*klr/rx)^2
         ' formula applies. A zero rx divides by zero in both branches.
         If klr < klr1 Then
-            Fc = fy - Fu ^ 2 / (48 * E) * (Kf * klr / rx) ^ 2
+            Fc = Fu - Fu ^ 2 / (48 * E) * (Kf * klr / rx) ^ 2
         Else
             Fc = 12 * E / (Kf * klr / rx) ^ 2
         End If
