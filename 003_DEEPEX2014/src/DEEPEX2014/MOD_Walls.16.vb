@@ -86,6 +86,7 @@ Partial Module MOD_Walls
             ReDim MyW.RES.VYI(W, k)
             ReDim MyW.RES.VYJ(W, k)
             ReDim MyW.dx(W, k)
+            ReDim MyW.dz(W, k)
 
             Dim mt(jj), dx1(jj), VI1(jj), VJ(jj) As Double
 
@@ -111,6 +112,7 @@ Partial Module MOD_Walls
 
                         kk = Mod_Math.Find_VALinBetweenX(MyW.RES.EL(j), Eltemp(ii), dx1(ii), Eltemp(ii + 1), dx1(ii + 1))
                         MyW.dx(j, i) = kk
+                        MyW.dz(j, i) = kk
                     End If
                 Next
                 ' A failure here is ignored so the remaining stages are still mapped.
@@ -282,6 +284,9 @@ Partial Module MOD_Walls
                     Catch ex As Exception
                         FAx = 100
                     End Try
+                    If Double.IsNaN(FAx) Then
+                        FAx = 100
+                    End If
                     MyW.StressCheck(i, MyN) = Math.Max(MyW.StressCheckM(i, MyN), FAx)
 
                 End If
