@@ -205,7 +205,9 @@ Partial Module MOD_Walls
             ' GFRP branch. Only the first-axis moment M is checked, and MYY is not used.
             For j = 0 To MyW.Nd          'COMPUTE CAPACITY OF BASE WALL
                 Dim FSgfrp As Double = FS
-                If MyW.DoNotUseBaseWall(j, MyN) = True Then Continue For
+                If MyW.DoNotUseBaseWall IsNot Nothing Then
+                    If MyW.DoNotUseBaseWall(j, MyN) = True Then Continue For
+                End If
 
                 Myrl = My_Myrr(MyW.SlabIndex(j))
                 Msl = mySs(MyW.SlabIndex(j))
@@ -233,12 +235,19 @@ Partial Module MOD_Walls
                     MyW.StressCheck(j, MyN) = Math.Max(MyW.StressCheckM(j, MyN), axial)
                 End If
 
-                ' MultL and MultR are read here before they are reassigned at 211-216, so they
-                ' hold whatever was stored before this pass. They are divided by FS again. e.g.
-                ' Mall=40, MultL=90, FS=1.5 gives min(40,60)=40, and M=50 then gives a ratio of
+                If SC(MyW.SlabIndex(j)).UseUserRebars Then
+                    MyW.MultR(j, MyN) = Myrl / FSgfrp
+                    MyW.MultL(j, MyN) = Msl / FSgfrp
+                Else
+                    MyW.MultR(j, MyN) = Myrl / FSgfrp
+                    MyW.MultL(j, MyN) = Myrl / FSgfrp
+                End If
+
+                ' MultL and MultR hold this pass's ultimate moments, already divided by FS. e.g.
+                ' Mall=40, MultL=60 gives min(40,60)=40, and M=50 then gives a ratio of
                 ' 1.25.
-                If Math.Abs(MyW.M(j, MyN)) > Math.Min(Mall(MyW.SlabIndex(j)), MyW.MultL(j, MyN) / FS) Then
-                    Ratio = Math.Abs(MyW.M(j, MyN)) / Math.Min(Mall(MyW.SlabIndex(j)), MyW.MultL(j, MyN) / FS)
+                If Math.Abs(MyW.M(j, MyN)) > Math.Min(Mall(MyW.SlabIndex(j)), MyW.MultL(j, MyN)) Then
+                    Ratio = Math.Abs(MyW.M(j, MyN)) / Math.Min(Mall(MyW.SlabIndex(j)), MyW.MultL(j, MyN))
                     ' Math.Max returns NaN if either input is NaN, so NaN is replaced by 100 to
                     ' keep StressCheck numeric.
                     If Double.IsNaN(Ratio) Then Ratio = 100.0
@@ -247,20 +256,13 @@ Partial Module MOD_Walls
                     ' triggered, overwrites it again.
                     MyW.StressCheckM(j, MyN) = Ratio
                 End If
-                If Math.Abs(MyW.M(j, MyN)) > Math.Min(Mall(MyW.SlabIndex(j)), MyW.MultR(j, MyN) / FS) Then
-                    Ratio = Math.Abs(MyW.M(j, MyN)) / Math.Min(Mall(MyW.SlabIndex(j)), MyW.MultR(j, MyN) / FS)
+                If Math.Abs(MyW.M(j, MyN)) > Math.Min(Mall(MyW.SlabIndex(j)), MyW.MultR(j, MyN)) Then
+                    Ratio = Math.Abs(MyW.M(j, MyN)) / Math.Min(Mall(MyW.SlabIndex(j)), MyW.MultR(j, MyN))
                     If Double.IsNaN(Ratio) Then Ratio = 100.0
                     MyW.StressCheck(j, MyN) = Math.Max(MyW.StressCheck(j, MyN), Ratio)
                     MyW.StressCheckM(j, MyN) = Ratio
                 End If
 
-                If SC(MyW.SlabIndex(j)).UseUserRebars Then
-                    MyW.MultR(j, MyN) = Myrl / FSgfrp
-                    MyW.MultL(j, MyN) = Msl / FSgfrp
-                Else
-                    MyW.MultR(j, MyN) = Myrl / FSgfrp
-                    MyW.MultL(j, MyN) = Myrl / FSgfrp
-                End If
             Next j
         End If
 
