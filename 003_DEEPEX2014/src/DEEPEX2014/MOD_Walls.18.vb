@@ -223,7 +223,7 @@ Partial Module MOD_Walls
             End If
         End If
         'handle second layer reinforcement (on the WEB)
-        If SL.Tsection_UseWeb2ndLayer And Nbot = 0 Then
+        If SL.Tsection_UseWeb2ndLayer And Ntop = 0 Then
             ctr = ctr + 1
             SL.UserRebars.Add(New MOD_ConcreteSections.ReinforcementLayer)
             ' This second layer is measured down from the top face, which is why Y1 is H - c.
