@@ -478,7 +478,7 @@ Partial Module MOD_Walls
                 DetermineAllowableMomentsFromEnvelope(MyWsec.SecondaryPile, EmptyM1, EmptyM2, PC2 * MyP(I), True)
                 M11 += EmptyM1 * nPileEmpty
                 M22 += EmptyM2 * nPileEmpty
-                Dim stcheck2 As Double = WALL_STR_CHECK(MyW.M(I, MyN), M11, M11, FS)
+                Dim stcheck2 As Double = WALL_STR_CHECK(MyW.M(I, MyN), M11, If(SP(MyW.SlabIndex(I)).UseUserRebars, M22, M11), FS)
                 MyW.StressCheckM(I, MyN) = stcheck2
                 Dim slabWS As MOD_ConcreteSections.ConcreteSection
                 slabWS = SP(nSLabs)
