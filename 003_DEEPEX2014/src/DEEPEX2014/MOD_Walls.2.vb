@@ -136,7 +136,7 @@ Partial Module MOD_Walls
                 Case 7 'RT Wall 
                     Call MOD_RT_WALL.SetUpRT_WallEI(MyW, n, DS.Staging(0).RT_Wal, M, DS.ProjectInfo, Wsec)
                 Case 8 'Combined Sheet
-                    Call SetUpCombinedSheetPileEI(MyW, n, DS.ProjectInfo.UnitSystem, DS.ProjectInfo, Wsec)
+                    Call SetUpCombinedSheetPileEI(MyW, n, DS.ProjectInfo.UnitSystem, DS.ProjectInfo, Wsec, nStart, nFIN, AddToValue)
                 Case 9 'Box Sheet 
                     Call SetUpBoxSheetPileEI(MyW, n, M, MyU, DS.ProjectInfo, Wsec, nStart, nFIN, AddToValue)
                 Case 10
@@ -325,6 +325,12 @@ Partial Module MOD_Walls
             ConvI = MyI.ConvE / MyI.ConvEA
             ConvL = MyI.ConvLD
         End If
+        Dim BaseEI(Math.Max(nD - nST, 0)) As Double
+        If AddToValue Then
+            For i As Integer = nST To nD
+                BaseEI(i - nST) = MyW.EI(i, n)
+            Next
+        End If
         Dim EI As Double
         'NOTE: Only set it up here if there is no reinforcement bars for the concrete.
         If Wsec.UseReinforcement = False Then
@@ -414,6 +420,11 @@ Partial Module MOD_Walls
         For i As Integer = nST To nD
             MyW.EI(i, n) = sum
         Next
+        If AddToValue Then
+            For i As Integer = nST To nD
+                MyW.EI(i, n) += BaseEI(i - nST)
+            Next
+        End If
 
 
     End Sub
@@ -584,7 +595,7 @@ Partial Module MOD_Walls
             x1 = Math.Max(x1, x2)
             If x1 >= 0 Then
                 ' Beff·x1³/3 is the concrete compression block about the neutral axis.
-                ICR = (Ixx + Ast * ((D / 2) - x1)) + (Beff * x1 ^ 3 / 3)
+                ICR = (Ixx + Ast * ((D / 2) - x1) ^ 2) + (Beff * x1 ^ 3 / 3)
             Else
                 ICR = Ixx
             End If
