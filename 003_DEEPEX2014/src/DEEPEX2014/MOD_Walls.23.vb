@@ -59,8 +59,8 @@ Partial Module MOD_Walls
                             End If
 
                             S2.Designation = DES
-                            S2.Shape = A(33)
-                            S2.Country = A(32)
+                            S2.Shape = A(38)
+                            S2.Country = A(37)
                             PCS.SystemWidth = A(5)
                             PCS.v = A(6)
                             PCS.v1 = A(7)
