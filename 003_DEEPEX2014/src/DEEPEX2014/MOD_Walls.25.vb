@@ -153,8 +153,8 @@ Partial Module MOD_Walls
                         End If
 
                     Else
-                        Lux(n) = 1
-                        Lb(n) = 1
+                        Lux(i) = 1
+                        Lb(i) = 1
                     End If
 
                     ' Floors both lengths at LbWallSection. This also turns a zero span from two
@@ -309,8 +309,8 @@ Partial Module MOD_Walls
                         End If
 
                     Else
-                        Lux(n) = 1
-                        Lb(n) = LbBelowExcavation
+                        Lux(i) = 1
+                        Lb(i) = LbBelowExcavation
                     End If
 
                 Next
@@ -445,8 +445,8 @@ Partial Module MOD_Walls
                             temp = MyWres.EL(i_SP(i2 - 1)) - MyWres.EL(i_SP(i2))
                         End If
                     Else
-                        Lux(n) = 1
-                        Lb(n) = 0.01
+                        Lux(i) = 1
+                        Lb(i) = 0.01
 
                     End If
 
