@@ -506,9 +506,9 @@ Partial Module MOD_Walls
                                 SecantPile_2ndReinf_Mcapacity(MyN, MyW, MyP, MCONC, MREB, DS, ConcreteCodes(DS.ConcCodeIndex), UseMyFS, MyWsec, MyPHI, P3)
                             Else
                                 If MyW.Is3D = False Then
-                                    Concrete_Pile_Mcapacity(MyN, MyW, MyP, MCONC, MREB, DS, ConcreteCodes(DS.ConcCodeIndex), FS_STR_Wall, MyWsec, MyPHI, MyGFRPISSER, DS.ProjectInfo)
+                                    Concrete_Pile_Mcapacity(MyN, MyW, MyP, MCONC, MREB, DS, ConcreteCodes(DS.ConcCodeIndex), UseMyFS, MyWsec, MyPHI, MyGFRPISSER, DS.ProjectInfo)
                                 Else
-                                    Concrete_Pile_Mcapacity3D(MyN, MyW, MyP, MCONC, MREB, DS, ConcreteCodes(DS.ConcCodeIndex), FS_STR_Wall, MyWsec, MyPHI, MyGFRPISSER, DS.ProjectInfo)
+                                    Concrete_Pile_Mcapacity3D(MyN, MyW, MyP, MCONC, MREB, DS, ConcreteCodes(DS.ConcCodeIndex), UseMyFS, MyWsec, MyPHI, MyGFRPISSER, DS.ProjectInfo)
                                 End If
                             End If
                         Else
