@@ -283,9 +283,9 @@ Partial Module MOD_Walls
                     With subXML
                         .Add_SimpleText("Unreinforced concrete wall capacity per ACI 318-19 using concrete " & GREEK_PHI)
                         If myLTConc = True Then
-                            Call MyXML.Add_SimpleEqual(GREEK_Lamda, "", "0.75", "light weight concrete")
+                            Call .Add_SimpleEqual(GREEK_Lamda, "", "0.75", "light weight concrete")
                         Else
-                            Call MyXML.Add_SimpleEqual(GREEK_Lamda, "", "1", "normal weight concrete")
+                            Call .Add_SimpleEqual(GREEK_Lamda, "", "1", "normal weight concrete")
 
                         End If
                         Call .Add_SimpleEqual(GREEK_PHI & "f", "t.des", "0.6 " & GREEK_Lamda & " fc.tension = " & Math.Round(FtensionAllowable, MyI.RoundF + 1), MyI.UnitFy)
@@ -358,7 +358,7 @@ Partial Module MOD_Walls
             If MySheet.Zxx <= 0 Then
                 S.Zxx = SheetPilePlasticSectionModulus(MySheet, MyI)
             Else
-                S.Zxx = MySheet.Zxx
+                S.Zxx = MySheet.Zxx * MySpacing
             End If
         End If
 
