@@ -225,7 +225,7 @@ Partial Module MOD_Walls
                 i = MyST.SurfaceL.GetUpperBound(0)
                 YN = Min(MyST.SurfaceL(i).Y, MyST.SurfaceR(0).Y)
                 For i = 0 To MyW.Nd
-                    If MyW.RES.EL(i) >= YN Then LU(i) = Max(MyW.Nd - YN, 1) : LB(i) = MyWsec.Lb Else LU(i) = 1 : LB(i) = 1
+                    If MyW.RES.EL(i) >= YN Then LU(i) = Max(MyW.RES.Top - YN, 1) : LB(i) = MyWsec.Lb Else LU(i) = 1 : LB(i) = 1
                 Next i
                 GoTo newjump
             End If
