@@ -70,7 +70,7 @@ Public Sub Vcapacity_PlainPileWall(ByRef MyN As Integer, ByRef MyW As Wall, ByRe
         End Select
 
         Dim Fvc As Double
-        Fvc = VFrFvc_ACI318(0, MyW.Fc, 0.6, MyU, MyI, True, IsPlainConcrete) * F5
+        Fvc = VFrFvc_ACI318(0, MyW.Fc, F4, MyU, MyI, True, IsPlainConcrete) * F5
 
         Dim MyThick As Double
         Dim TF As Double 'total factored vcap
@@ -230,7 +230,7 @@ Public Sub Vcapacity_PlainPileWall(ByRef MyN As Integer, ByRef MyW As Wall, ByRe
         End Select
 
         Dim Fvc As Double
-        Fvc = VFrFvc_ACI318(0, Row_Fc, F4, MyU, MyI, True, True)
+        Fvc = VFrFvc_ACI318(0, Row_Fc, F4, MyU, MyI, True, True) * F5
         Dim MyThick As Double
         Dim TF As Double 'total factored vcap
 
@@ -293,7 +293,7 @@ Public Sub Vcapacity_PlainPileWall(ByRef MyN As Integer, ByRef MyW As Wall, ByRe
                     ' This branch only runs when DiaphH exceeds half the spacing, so the Acos
                     ' argument is below 1.
                     MyThick = DiaphR * Math.Sin(theta) * 2
-                    TF = MyThick * SpacingBetweenPiles * Fvc * 4 * 2
+                    If SpacingBetweenPiles >= 0 Then TF = MyThick * SpacingBetweenPiles * Fvc * 4 * 2
                 End If
             End If
         End If
@@ -358,7 +358,7 @@ Public Sub Vcapacity_PlainPileWall(ByRef MyN As Integer, ByRef MyW As Wall, ByRe
                 End If
         End Select
 
-        Dim Fvc As Double = VFrFvc_ACI318(0, Row_Fc, F4, MyU, MyI, True, True)
+        Dim Fvc As Double = VFrFvc_ACI318(0, Row_Fc, F4, MyU, MyI, True, True) * F5
 
         Dim MyThick As Double
         Dim TF As Double
@@ -648,7 +648,7 @@ Public Sub Vcapacity_PlainPileWall(ByRef MyN As Integer, ByRef MyW As Wall, ByRe
 
                 Case 2 'secant pile walls
                     If MyWsec.UseReinforcement = False Then
-                        DidRedesignHappen = Redesign_SecantPileWall(MyWsec, TopWallIndex, BottomWallIndex, Stage_ID_N, Stage_ID_M, Lu1, Lu2,
+                        DidRedesignHappen = Redesign_SecantPileWall(MyWsec, TopWallIndex, BottomWallIndex, Stage_ID_M, Stage_ID_N, Lu1, Lu2,
                                DS.MySteelCode, MyR, MyI.UnitSystem, MyI, DS.SizeStandard, MyWres, P3, DS.ModelOptOptions.ReturnPrefferedWallSizeArray(2, False, MyI), DS:=DS, UserSoilCodeIndex1:=UserSoilCodeIndex1)
 
                     Else
