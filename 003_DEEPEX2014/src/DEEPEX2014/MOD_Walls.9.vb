@@ -109,7 +109,10 @@ Partial Module MOD_Walls
             If SP.Count - 1 >= 0 Then
                 ok = Redesign_Wall_WithSupports(Winst, ST, SP, DEEP_REDtemp, Ipi, 0, DS, UserSoilCodeIndex1, WtempR, WtempW, P3, -1)
             End If
-        Catch ex As Exception : End Try
+        Catch ex As Exception
+            If RunInSilentMode = False Then MsgBox(ex.ToString, MsgBoxStyle.OkOnly, MyProgName & ": Error Determining Req Wall Parameters")
+            If MyScratch IsNot Nothing Then MyScratch.WriteMSG("        " & ex.ToString)
+        End Try
         Try
             Try
                 If ok = True Then
@@ -394,9 +397,9 @@ Jmp100:
         Dim min3 As Double = MyW.Sheet.Tf
         Dim Tf_S As Double
         If bcR.StressCheck >= bcL.StressCheck Then
-            bcS = bcR : bfS = bfR : iCritS = iCritR : nCritS = nCritR : min3 = min2 : Tf_S = Tf_L
+            bcS = bcR : bfS = bfR : iCritS = iCritR : nCritS = nCritR : min3 = min2 : Tf_S = Tf_R
         Else
-            bcS = bcL : bfS = bfL : iCritS = iCritL : nCritS = nCritL : min3 = min : Tf_S = Tf_R
+            bcS = bcL : bfS = bfL : iCritS = iCritL : nCritS = nCritL : min3 = min : Tf_S = Tf_L
         End If
         ' An empty sheet-pile list uses the file-based search, which OverrideFileNumber can
         ' redirect. Otherwise only the listed sections are tried.
