@@ -34,7 +34,7 @@ Partial Public Module MOD_Walls
 
         Dim NST As Integer = DS.GetNumberOfStages()
         Dim MaxEL As Double = MyWall.Top
-        Dim MinEL As Double = -1000000000.0
+        Dim MinEL As Double = MaxEL
         Dim E As Double
         E = MyWall.Top - MyWall.L
 
@@ -307,7 +307,7 @@ Partial Public Module MOD_Walls
             ' once the foot lies below the next node.
             If MyWres.RES.EL(MyWres.RES.EL.GetUpperBound(0)) < MyWall.Top - MyWall.L Then
                 temp1 = MyWall.Top - MyWall.L
-                For i = MyWall.Nd - 1 To 0 Step -1
+                For i = MyWres.RES.EL.GetUpperBound(0) - 1 To 0 Step -1
                     If temp1 <= MyWres.RES.EL(i) And temp1 > MyWres.RES.EL(i + 1) Then
                         MyWres.RES.EL(i) = temp1
                         Exit For
@@ -392,7 +392,7 @@ Partial Public Module MOD_Walls
         Else
             If RedimRTB Then
                 Set_RT_Wall_Angles(DS.Staging(RTwindex).RT_Wal, MyW, W)
-                Refine_RT_Wall_EL(DS.Staging(RTwindex).RT_Wal, P3.Borings(1)) ' Adds points up to Max Defined Wall Length
+                Refine_RT_Wall_EL(DS.Staging(RTwindex).RT_Wal, P3.Borings(DS.BoringIndex)) ' Adds points up to Max Defined Wall Length
             End If
         End If
 
@@ -433,9 +433,9 @@ Partial Public Module MOD_Walls
         Dim NW As Integer = DS.GetNumberOfWalls()
         For iW = 0 To NW
             'Use SetupWall Elevation to keep track of what is happening
-            SetUpWallElevationsNew(DS.Supports, DS.Staging(0), P3.Borings(DS.BoringIndex), DS, 0, True, P3)
+            SetUpWallElevationsNew(DS.Supports, DS.Staging(iW), P3.Borings(DS.BoringIndex), DS, iW, True, P3)
             Try
-                RedimensionWallParameters(DS.Staging(iW).Wres, NST, DS, True, DS.Staging(iW).MyWall.MyRT_WallIndex, iW, DS.Staging(iW).MyWall, P3)
+                RedimensionWallParameters(DS.Staging(iW).Wres, NST, DS, True, iW, iW, DS.Staging(iW).MyWall, P3)
             Catch ex As Exception
                 tempError = ex.ToString
             End Try
