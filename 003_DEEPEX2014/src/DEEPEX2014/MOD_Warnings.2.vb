@@ -65,6 +65,7 @@ GoodStuff1:
                 ' The second wall is checked only when the design uses a right wall.
                 If DS.UseRightWall = False Then GoTo GoodStuff2
 
+                Uret = DS.Staging(1).S(MyN).SurfaceL.GetUpperBound(0)
                 CanThis = Math.Max(DS.Staging(1).S(MyN).SurfaceL(Uret).Y, DS.Staging(1).S(MyN).SurfaceR(0).Y)
                 CanThis = Math.Max(CanThis, DS.Staging(1).MyWall.Top)
                 Coret = Math.Min(DS.Staging(1).S(MyN).SurfaceL(Uret).Y, DS.Staging(1).S(MyN).SurfaceR(0).Y)
@@ -151,7 +152,7 @@ GoodStuff2:
         If DS.UseRightWall = False Then GoTo DONE_Warnings_WallFriction
 
 
-        Select Case DS.MyWall(10).DFrictionType
+        Select Case DS.Staging(1).MyWall.DFrictionType
             Case 0
                 'nothing
             Case 1
@@ -290,11 +291,10 @@ DONE_Warnings_WallFriction:
             Else
                 For aa = 0 To w1
                     If DS.Supports(aa).WallIndex = 0 Or DS.Supports(aa).WallIndexEnd = 0 Then ' for walls
-                        If DS.Supports(aa).IsActive(indx) = True Then 'for active supports at every stage
+                        If DS.Supports(aa).IsActive(MyN) = True Then 'for active supports at every stage
                             CantileverExists = True
-                            ' REBOOm skips only the rest of the driving-side checks; the
-                            ' below-grade, resisting and beam-model checks still run.
-                            GoTo REBOOm
+                            ' One active support is enough, so the search stops here.
+                            Exit For
                         End If
                     End If
                 Next
