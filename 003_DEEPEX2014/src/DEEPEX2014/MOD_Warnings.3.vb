@@ -135,7 +135,7 @@ Partial Module MOD_Warnings
                     df = Math.Max(df, 0.0)
                     dc = dbot - df * 1.5
                     If DS.Staging(1).S(i).SETTL_Calc Then 'Checking only if SE is calculated
-                        If Not DS.Staging(1).S(i).Clough_Factors Then CheckObj = "Clouph Factors for stage settlements not used" : ICurrent = 66 : STW(ICurrent).AddFromStandardWarning(W, STW(ICurrent), DS_Index, 0, i, i, " (Right Wall)", CheckObj, " (Right Wall)")
+                        If Not DS.Staging(1).S(i).Clough_Factors Then CheckObj = "Clouph Factors for stage settlements not used" : ICurrent = 66 : STW(ICurrent).AddFromStandardWarning(W, STW(ICurrent), DS_Index, 1, i, i, " (Right Wall)", CheckObj, " (Right Wall)")
                         If df > 0.0 Then 'There are soil layers to check
                             dtop = 1.5 * df / 15 'Distance for check
                             kCheck = 0
@@ -144,7 +144,7 @@ Partial Module MOD_Warnings
                                 If m.SoilType = eSoilType.Clay Then Exit Do
                                 kCheck += 1
                             Loop Until kCheck > 15
-                            If m.SoilType <> eSoilType.Clay And DS.UseSlopeFSforClough = False Then ICurrent = 67 : CheckObj = "Basal stability used for settlements but no clay layer can be found in influence depth." : STW(ICurrent).AddFromStandardWarning(W, STW(ICurrent), DS_Index, 0, i, i, "(Right wall)", CheckObj, " (Right Wall)")
+                            If m.SoilType <> eSoilType.Clay And DS.UseSlopeFSforClough = False Then ICurrent = 67 : CheckObj = "Basal stability used for settlements but no clay layer can be found in influence depth." : STW(ICurrent).AddFromStandardWarning(W, STW(ICurrent), DS_Index, 1, i, i, "(Right wall)", CheckObj, " (Right Wall)")
                         End If
                     End If
                 End If
