@@ -423,7 +423,7 @@ Nextj:
                         If wi < 1 Then
                             STW(messageindex).AddFromStandardWarning(W, STW(messageindex), DS_index, Windex, ist, ist, "", Value, Wwarn, ST(ist).ToeFS_required.FS_toe_Passive)
                             W(W.Count - 1).Recommend = 1
-                            If ST(ist).ToeFS_required.FS_toe_Rotation.IsAvailable = True Then W(W.Count - 1).Recommend = ST(ist).ToeFS_required.FS_toe_Passive.FSval
+                            If ST(ist).ToeFS_required.FS_toe_Passive.IsAvailable = True Then W(W.Count - 1).Recommend = ST(ist).ToeFS_required.FS_toe_Passive.FSval
                         End If
                     End If
                     If ST(ist).Use_FS_Embed = True Then
@@ -433,7 +433,7 @@ Nextj:
                         If wi < 1 Then
                             STW(messageindex).AddFromStandardWarning(W, STW(messageindex), DS_index, Windex, ist, ist, "", Value, Wwarn, ST(ist).ToeFS_required.FS_toe_Length)
                             W(W.Count - 1).Recommend = 1
-                            If ST(ist).ToeFS_required.FS_toe_Rotation.IsAvailable = True Then W(W.Count - 1).Recommend = ST(ist).ToeFS_required.FS_toe_Length.FSval
+                            If ST(ist).ToeFS_required.FS_toe_Length.IsAvailable = True Then W(W.Count - 1).Recommend = ST(ist).ToeFS_required.FS_toe_Length.FSval
                         End If
                     End If
                 End If
