@@ -90,7 +90,7 @@ Partial Module MOD_Warnings
                                 Dim [ctype] As Integer = 9
                                 Dim tmp As Double = Math.Abs(Math.Round(DS.Supports(iW).Fx(iSt), 3))
                                 STW([ctype]).AddFromStandardWarning(W, STW([ctype]), DS_Index, DS.Supports(iW).WallIndex, iSt, iW, WarningHeader, tmp, Location)
-                                W(W.Count - 1).Recommend = W(W.Count - 1).Recommend & ". PallGEO= " & Math.Round(DS.Supports(iW).PallGEO(iSt), 3)
+                                W(W.Count - 1).Recommend = W(W.Count - 1).Recommend & ". PallGEO= " & Math.Round(DS.Supports(iW).PallGEO(iSt), 3) & " " & P3.GeneralInfo.UnitF
                             End If
 
                         End If
