@@ -35,6 +35,7 @@ Partial Module MOD_Warnings
                             'Positive Moment Definition (for unit width)
                             If MyW.MultR(a, i) > 0 Then D = Math.Abs(MyW.MI(a, i) / MyW.MultR(a, i)) Else D = 1000
                             If MaxMIdx < D Then
+                                IMIdx = i
                                 MaxMIdx = Math.Max(MaxMIdx, D) 'Max f tension
                                 MaxMI_DXreq = Math.Abs(MyW.MI(a, i))
                             End If
@@ -63,6 +64,7 @@ Partial Module MOD_Warnings
                                 iTYPE = -1
                                 If MyW.MultL(a, i) > 0 Then D = Math.Abs(MyW.MJ(a, i) / MyW.MultL(a, i)) Else D = 1000
                                 If MaxMIsx < D Then
+                                    IMIsx = i
                                     MaxMIsx = Math.Max(MaxMIsx, D)
                                     MaxMI_SXreq = Math.Abs(MyW.MJ(a, i))
                                 End If
@@ -98,6 +100,7 @@ Partial Module MOD_Warnings
                             iTYPE = 1
                             If MyW.VultR(a, i) > 0 Then D = Math.Abs(MyW.VJ(a, i) / MyW.VultR(a, i)) Else D = 1000
                             If MaxVIsx < D Then
+                                IVIsx = i
                                 MaxVIsx = Math.Max(MaxVIsx, D)
                                 MaxVI_SXreq = Math.Abs(MyW.VJ(a, i))
 
@@ -106,6 +109,7 @@ Partial Module MOD_Warnings
                             iTYPE = -1
                             If MyW.VultL(a, i) > 0 Then D = Math.Abs(MyW.VJ(a, i) / MyW.VultL(a, i)) Else D = 1000
                             If MaxVIdx < D Then
+                                IVIdx = i
                                 MaxVIdx = Math.Max(MaxVIdx, D)
                                 MaxVI_DXreq = Math.Abs(MyW.VJ(a, i))
 
@@ -161,6 +165,7 @@ Partial Module MOD_Warnings
             Dim icela As Integer = WL.WallProperty(i)
             If WL.Shear_ReinforcementIsChecked(i) Then
                 j = 85
+                D = 0
                 isOK = WL.Shear_MeetsMinArea(i)
                 ' A code-required area below zero means no minimum applies, so no warning is
                 ' raised.
@@ -518,6 +523,8 @@ L0:
                     cf = U(W.MyU - 1).L / U(MyU - 1).L
                     ' Length values are always rounded to one decimal, whatever the unit system.
                     iV = 1
+                Case Else
+                    Exit Sub
             End Select
             W.ValueRec = CDbl(W.ValueRec) * cf
             Dim sd As Double
@@ -528,10 +535,14 @@ L0:
         Shared Sub MofifyUnitsForAll(ByRef W As List(Of Warning), ByRef MyUnit As Integer, ByRef U() As UnitConversion)
             Dim i As Integer
             Try
-                ' An exception on one warning, such as a ValueRec that is not numeric, stops the
-                ' loop and leaves the later warnings unconverted.
+                ' An exception on one warning, such as a ValueRec that is not numeric, leaves
+                ' that warning unconverted and the loop goes on with the later warnings.
                 For i = 0 To W.Count - 1
-                    W(i).ModifyUnit(W(i), MyUnit, U)
+                    Try
+                        W(i).ModifyUnit(W(i), MyUnit, U)
+                    Catch ex As Exception
+
+                    End Try
                 Next
             Catch ex As Exception
 
