@@ -124,14 +124,14 @@ Module MOD_WaterFlowNet
             ' indices. For example, 16 and 12 become 16 and 29: column 16 is wall 0's left face,
             ' 17 its right face, and 29 wall 1's left face.
             wallDx(0) = (DS.Staging(0).MyWall.X - GRF.Xmin) / (nxW(0))
+            'Calculate the right number of x, from last wall untill Xmax (right border)
+            nxTOTAL = Int((GRF.Xmax - DS.Staging(walls).MyWall.X - DS.GetWallSection(walls, P3).GetSectionWidth) / GRID_D_X)
             If walls > 0 Then
                 'Calculate the right number of x (for each wall)
                 For i = 1 To walls
                     nxW(i) = Int((DS.Staging(i).MyWall.X - DS.Staging(i - 1).MyWall.X - DS.GetWallSection(i - 1, P3).GetSectionWidth) / GRID_D_X)
                     wallDx(i) = (DS.Staging(i).MyWall.X - DS.Staging(i - 1).MyWall.X - DS.GetWallSection(i - 1, P3).GetSectionWidth) / (nxW(i))
                 Next
-                'Calculate the right number of x, from last wall untill Xmax (right border)
-                nxTOTAL = Int((GRF.Xmax - DS.Staging(walls).MyWall.X - DS.GetWallSection(walls, P3).GetSectionWidth) / GRID_D_X)
                 DX_R = (GRF.Xmax - DS.Staging(1).MyWall.X - DS.Staging(1).MyWall.W) / (nxTOTAL)
             End If
 
@@ -184,7 +184,7 @@ Module MOD_WaterFlowNet
             ' down to the toe, and the remaining rows run on to GRF.Ymin.
             For i = 0 To nxW(0)
                 X1 = Pw(0, 0).X + (DS.Staging(0).MyWall.X - GRF.Xmin) * i / nxW(0)
-                ystep = Yw - DS.Staging(0).MyWall.Top + DS.Staging(0).MyWall.L
+                ystep = Yw - YelW(0)
                 For j = 0 To nyW(0)
                     Pw(i, j).X = X1
                     Pw(i, j).Y = Yw - (ystep * j / nyW(0))
@@ -609,10 +609,12 @@ Module MOD_WaterFlowNet
                 With DS.Staging(walls).S(MyN)
                     'I adjusted DX to the proper one
                     Dim DX As Double = DS.GetWallSection(walls, P3).GetSectionWidth
-                    ' XL and Xr are declared outside the wall loop. For later walls they start
-                    ' with the previous wall's columns, and the ±0.25 searches run only while they
-                    ' are still 0.
+                    ' XL and Xr are declared outside the wall loop. They are reset for each active
+                    ' wall, and the ±0.25 searches run only when no exact match was found.
                     If .AnyWallIsActive Then
+                        XL = 0
+                        Xr = 0
+                        closestJNodeForWall = 0
                         YL = .WallTopActive
                         YR = .WallBottomActive
                         VERnoN = YL - YR
@@ -1171,7 +1173,7 @@ check_yL:               For j = 0 To jb
                 Wo = Pw(0, Ny_A(0)).Ho
                 nxC = (nxW(nWalls) + nxW(nWalls - 1)) / 2
                 Wb = Pw(ny, Ny_A(ny)).Ho
-                Wc = Pw(nxC, Ny_A(ny)).Ho
+                Wc = Pw(nxC, Ny_A(nxC)).Ho
                 If ws.UseCustomSurface Then
 
                 Else
@@ -1188,13 +1190,13 @@ check_yL:               For j = 0 To jb
                                 Pw(i, Ny_A(i)).FreeToMove = True
                             End If
                         Next
-                    ElseIf Wb < Wc < Wo Then
+                    ElseIf Wb < Wc And Wc < Wo Then
                         For i = 1 To nxW(nWalls - 1)
                             If Ny_A(i) >= 0 Then
                                 Pw(i, Ny_A(i)).FreeToMove = True
                             End If
                         Next
-                    ElseIf Wo > Wc > Wo Then
+                    ElseIf Wo < Wc And Wc < Wb Then
                         For i = ny - 1 To nxW(1) + 1 Step -1
                             If Ny_A(i) >= 0 Then
                                 Pw(i, Ny_A(i)).FreeToMove = True
@@ -1266,7 +1268,7 @@ check_yL:               For j = 0 To jb
                                 If Pw(i, j).IsActive And Pw(i, j).DefinedHead = False Then
                                     Pw(i, j).u = MODwater.Water_UatXYZ(MyN, DS, Pw(i, j).X, Pw(i, j).Y, Yel, DS.ProjectInfo)
                                     Pw(i, j).H = Pw(i, j).u / g + Pw(i, j).Y
-                                    Pw(i, j).Ho = Pw(i, j).Ho
+                                    Pw(i, j).Ho = Pw(i, j).H
                                 End If
                             Next
                         Next
@@ -1282,7 +1284,7 @@ check_yL:               For j = 0 To jb
                                     If Pw(i, j).SoilType = 1 Then
                                         Pw(i, j).u = MODwater.Water_UatXYZ(MyN, DS, Pw(i, j).X, Pw(i, j).Y, Yel, DS.ProjectInfo)
                                         Pw(i, j).H = Pw(i, j).u / g + Pw(i, j).Y
-                                        Pw(i, j).Ho = Pw(i, j).Ho
+                                        Pw(i, j).Ho = Pw(i, j).H
                                     End If
                                 End If
                             Next
