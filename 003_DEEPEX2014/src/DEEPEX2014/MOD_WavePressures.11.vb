@@ -148,14 +148,14 @@ Partial Module MOD_WavePressures
                 Dim rat As Double = Math.Min(z_rel_abs / Rdesign, 1.0)
                 kh = 0.5 - 0.5 * Math.Cos(Math.PI * rat)
                 If MyXML IsNot Nothing Then MyXML.Add_SimpleEqual("DZ", "rel.berm", Math.Round(z_rel_abs, 3), MyI.UnitL)
-                If MyXML IsNot Nothing Then MyXML.Add_FractionSimple("rat", "h", "DZ", "", "R", "u2%smooth", Math.Round(kh, 3), " ")
+                If MyXML IsNot Nothing Then MyXML.Add_FractionSimple("rat", "h", "DZ", "", "R", "u2%smooth", Math.Round(rat, 3), " ")
                 If MyXML IsNot Nothing Then MyXML.Add_SimpleEqual("K", "h", "0.5 - 0.5 cos(" & Mod_Math.GREEK_PI & " rat1) = " & Math.Round(kh, 3), " Eq. 5.18 Rock manual")
 
             Else
                 Dim rat As Double = Math.Min(z_rel_abs / (2.0 * Hmo), 1.0)
                 kh = 0.5 - 0.5 * Math.Cos(Math.PI * rat)
 
-                If MyXML IsNot Nothing Then MyXML.Add_FractionSimple("rat", "h", "DZ", "", "2 H", "mo", Math.Round(kh, 3), " ")
+                If MyXML IsNot Nothing Then MyXML.Add_FractionSimple("rat", "h", "DZ", "", "2 H", "mo", Math.Round(rat, 3), " ")
                 If MyXML IsNot Nothing Then MyXML.Add_SimpleEqual("K", "h", "0.5 - 0.5 cos(" & Mod_Math.GREEK_PI & " rat1) = " & Math.Round(kh, 3), " Eq. 5.18 Rock manual")
             End If
 
