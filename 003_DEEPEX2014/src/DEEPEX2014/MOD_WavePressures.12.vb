@@ -137,10 +137,8 @@ Partial Module MOD_WavePressures
 
                 '# Stop iterating if we've exited the relevant elevation range
                 If waveDirection < 0 AndAlso segYMax >= ELW Then Exit For  '# Coming from ELW going down
-                ' Every segment that reaches this point has segYMin <= ELW, so with waveDirection
-                ' >= 0 the loop always stops after the first non-vertical segment that touches the
-                ' band.
-                If waveDirection >= 0 AndAlso segYMin <= ELW Then Exit For  '# Coming from seaward going up
+                ' With waveDirection >= 0 the loop stops once a segment reaches ELW.
+                If waveDirection >= 0 AndAlso segYMax >= ELW Then Exit For  '# Coming from seaward going up
             Next
 
             If totalHorizontalLength > 0.000001 Then
@@ -223,7 +221,7 @@ Partial Module MOD_WavePressures
             Dim alpha As Double = CrownWall_Jensen_Alpha(CAT)
             Dim beta As Double = CrownWall_Jensen_beta(CAT)
             Dim Ddock As Double = 0  '//Not sure what to use for this value thus I set it ot zero
-            ' Negative Hs is floored to 0. With Hs = 0 the denominator is -beta, so the pressure
+            ' Negative Hs is floored to 0. With Hs = 0 the factor is -beta, so the pressure
             ' comes out negative.
             Dim Hsis As Double = Math.Max(Me.Hs - Ddock, 0)
             Dim RcaJENSEN As Double = CrownWall_Jensen_Rcb(CAT)
@@ -236,15 +234,15 @@ Partial Module MOD_WavePressures
             '//dc = water depth above the wall
             '//L0p W0ave length in the section at depth dc
             '//gw = water Density
-            Dim d As Double = gw * dc * Lop / (alpha * Hs / Rca - beta)
+            Dim d As Double = gw * dc * Lop * (alpha * Hs / Rca - beta)
             Return d
         End Function
 
         Public Shared Function WaveRunUpImpactPressure_Jensen_Bradbury_1988_Equation(ByRef Hs As Double, ByRef Rca As Double, ByRef dc As Double, ByRef Lop As Double, ByRef alpha As Double, ByRef beta As Double, ByRef gw As Double) As Double
             Dim ruLOht_Impact As Double = WaveRunUpImpactForce_Jensen_Bradbury_1988(Hs, Rca, dc, Lop, alpha, beta, gw)
-            ' dc cancels, so the result is gw * Lop / (alpha * Hs / Rca - beta), and dc = 0 gives
-            ' NaN. Example for CAT 0 with Hs = 4, Lop = 50, gw = 10: 500 / (0.051 * 4 / 5.6 -
-            ' 0.026) ≈ 47945.
+            ' dc cancels, so the result is gw * Lop * (alpha * Hs / Rca - beta), and dc = 0 gives
+            ' NaN. Example for CAT 0 with Hs = 4, Lop = 50, gw = 10: 500 * (0.051 * 4 / 5.6 -
+            ' 0.026) ≈ 5.21.
             Return ruLOht_Impact / dc
         End Function
 
@@ -313,7 +311,7 @@ Partial Module MOD_WavePressures
                     d = 0.028
                 Case 4
                     ' Any CAT outside 0–4 leaves d at 0, unlike CrownWall_Jensen_Rcb, which falls
-                    ' back to the CAT 0 value. Alpha and beta of 0 make the pressure denominator
+                    ' back to the CAT 0 value. Alpha and beta of 0 make the pressure factor
                     ' zero.
                     d = 0.011
             End Select
