@@ -46,11 +46,11 @@ Partial Module MOD_WavePressures
                 If bermDIM.HasBerm Then
                     Dim iu As Integer = DS.Staging(Windex).S(MyN).SurfaceL.GetUpperBound(0)
                     If iu > 1 Then
-                        ' The scan runs from the end next to the last point back to index 1 and
+                        ' The scan runs from the end next to the last point back to index 0 and
                         ' takes the first segment that rises from k to k+1. Rounding Y to 4
-                        ' decimals keeps near-flat segments from counting as a rise. Index 0 is
-                        ' never a segment start, and the scan needs at least three points.
-                        For k As Integer = iu - 1 To 1 Step -1
+                        ' decimals keeps near-flat segments from counting as a rise. The scan
+                        ' needs at least three points.
+                        For k As Integer = iu - 1 To 0 Step -1
                             If Math.Round(DS.Staging(Windex).S(MyN).SurfaceL(k).Y, 4) < Math.Round(DS.Staging(Windex).S(MyN).SurfaceL(k + 1).Y, 4) Then
                                 ij = k
                                 Exit For
