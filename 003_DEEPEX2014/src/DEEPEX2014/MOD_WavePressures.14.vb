@@ -215,7 +215,7 @@ Partial Module MOD_WavePressures
             Ppulse = pp * (gw) * (ax + waterdepth)
 
 
-            pp_base_pulse = ppulse * (zbase - LBottomActive)
+            pp_base_pulse = pp * (gw) * (zbase - LBottomActive)
             zTOPpulse = SWL + ax + waterdepth
 
             If Not MyXML Is Nothing Then
