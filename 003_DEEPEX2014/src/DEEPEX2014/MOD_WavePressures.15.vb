@@ -135,9 +135,9 @@ Partial Module MOD_WavePressures
             Dim bc_h As Double = Bcrest / Hi
 
             Dim ct As Double
-            ' The branch depends on the absolute crest width in project length units, not on
-            ' Bcrest/Hs.
-            If Bcrest < 10 Then
+            ' The branch depends on the crest width relative to the incident wave height,
+            ' Bcrest/Hi.
+            If bc_h < 10 Then
                 ct = -0.4 * Rc / Hs + 0.64 * (Bcrest / Hs) ^ (-0.31) * (1 - Math.Exp(-0.5 * xi_p))
                 If MyXML IsNot Nothing Then MyXML.Add_SimpleEqual("C", "t", "-0.4 Rc/Hs + 0.64(B.crest/Hs)^(-0.31) * (1 - e^(-0.5 " & GREEK_Xi & ".p))= " & Math.Round(ct, 3), " Eq. 5.66")
             Else
