@@ -25,7 +25,7 @@ Partial Module MOD_WavePressures
                 L = New Dpoint() With {.X = ST.SurfaceL(0).X, .Y = ST.SurfaceL(0).Y}
             Else
                 If ctrRight <= ST.SurfaceR(ST.SurfaceR.GetUpperBound(0)).Y Then Return 0
-                LxWater = FindIntersectionFromLeft(ST.SurfaceL, ctrRight)
+                LxWater = MOD_WavePressures.FindIntersectionFromRight(ST.SurfaceR, ctrRight)
                 wToeX = FindBreakwaterToe(ST.SurfaceR, LxWater, False, ctrRight, DS, MyN, P3)
                 wTopX = ctrRight
                 Dim n As Integer = ST.SurfaceR.GetUpperBound(0)
@@ -179,7 +179,7 @@ Partial Module MOD_WavePressures
             Return rLayer
         End Function
         Public Shared Function MediamWeightArmorstone_Hudson_1957(ByRef gamma_apparent As Double, ByRef Kd As Double, ByRef Delta_Stone As Double, ByRef Hwave As Double, ByRef alpha_rad As Double) As Double
-            Dim ArmorStoneWeightMedian As Double = gamma_apparent * (Hwave ^ 3) / (Kd * Delta_Stone * cot(alpha_rad))
+            Dim ArmorStoneWeightMedian As Double = gamma_apparent * (Hwave ^ 3) / (Kd * (Delta_Stone ^ 3) * cot(alpha_rad))
             Return ArmorStoneWeightMedian
         End Function
         ''' <summary>
@@ -494,7 +494,7 @@ Partial Module MOD_WavePressures
                 wTopY = cteLeft
             Else
                 If ctrRight <= st.SurfaceR(st.SurfaceR.GetUpperBound(0)).Y Then Return 0
-                LxWater = FindIntersectionFromLeft(st.SurfaceL, ctrRight)
+                LxWater = MOD_WavePressures.FindIntersectionFromRight(st.SurfaceR, ctrRight)
                 wToeX = FindBreakwaterToe(st.SurfaceR, LxWater, False, ctrRight, DS, MyN, P3)
                 wTopY = ctrRight
             End If
@@ -575,9 +575,9 @@ Partial Module MOD_WavePressures
                     porosityList.Add(nPor)
                     Dim Nstab As Double = CalculateWaveDamageSpecificMethod(WaveDamageMethod, nWAVES, slopeAngle, sd, w, xi_m, nPor, MyN, kd, Cpl, Cs, Hm0, Hbreak, xi_s1)
                     res.Nstab_NotAdjusted = Nstab
-                    res.Nstab = Nstab * mf
-                    res.kd = kd
                     res.Nstab = Nstab
+                    res.kd = kd
+                    res.Nstab = Nstab * mf
                     res.nPOR = nPor
                     NstabList.Add(Nstab)
                 End If
@@ -656,8 +656,8 @@ Partial Module MOD_WavePressures
 
             'Walk inside the structure until an impermeable or fine layer is found
             Do While yc > ELtoe + minDepth
-                yc += Math.Sin(alpha_DIR) * stepLength
-                xc += Math.Cos(alpha_DIR) * stepLength
+                yc += Math.Sin(alpha_DIR * PI / 180) * stepLength
+                xc += Math.Cos(alpha_DIR * PI / 180) * stepLength
                 Dim layer As Integer = LayerAt_XYZ(MyN, xc, yc, DS, MyB, DS.UseCustomLineMode, MySoils, P3)
                 Dim isNewLayer As Boolean = False
                 If layerIds.Count = 0 Then
