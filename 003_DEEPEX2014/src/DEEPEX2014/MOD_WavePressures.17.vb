@@ -100,7 +100,7 @@ Partial Module MOD_WavePressures
 
                 If ELW2 <= st.SurfaceR(st.SurfaceR.GetUpperBound(0)).Y Then Return Nothing
 
-                X_int = FindIntersectionFromLeft(st.SurfaceL, ELW2)
+                X_int = MOD_WavePressures.FindIntersectionFromRight(st.SurfaceR, ELW2)
                 xToe = FindBreakwaterToe(st.SurfaceR, X_int, False, ELW2, DS, MyN, P3)
                 XRUNUP = ELW2
             End If
@@ -373,7 +373,7 @@ Partial Module MOD_WavePressures
 
             Else
                 If ELw2 <= st.SurfaceR(st.SurfaceR.GetUpperBound(0)).Y Then Return 0
-                X_int = FindIntersectionFromLeft(st.SurfaceL, ELw2)
+                X_int = MOD_WavePressures.FindIntersectionFromRight(st.SurfaceR, ELw2)
                 xToe = FindBreakwaterToe(st.SurfaceR, X_int, False, ELw2, DS, MyN, P3)
                 ELW = ELw2
                 xtoe2 = Math.Max(runUPPT.X, st.SurfaceR(0).X)
@@ -387,6 +387,8 @@ Partial Module MOD_WavePressures
             ' from 10 to 30 the samples are at 10, 15, 20, 25 and 30. Floating-point stepping can
             ' drop the last one.
             Dim deltaX As Double = (xtoe2 - X_int) / NumNotionalPerms
+            If Double.IsNaN(deltaX) Then Return 0
+            If deltaX = 0 Then deltaX = 1
 
             Dim NumSamples As Integer = 0
             For xSample As Double = X_int To xtoe2 Step deltaX
@@ -709,7 +711,7 @@ Partial Module MOD_WavePressures
         ''' <returns></returns>
         Public Shared Function ShieldsParameter_PSIcritical_Chezy(ByVal uCrit As Double, ByRef Boyant_densityStones As Double, ByVal Dstones As Double, ByRef g As Double, ByRef Cchezy As Double) As Double
 
-            Dim PSI As Double = uCrit / ((Cchezy ^ 2) * Boyant_densityStones * Dstones / g)
+            Dim PSI As Double = (uCrit ^ 2) / ((Cchezy ^ 2) * Boyant_densityStones * Dstones / g)
 
             Return PSI
         End Function
