@@ -68,8 +68,8 @@ Partial Module MOD_WavePressures
             ' Record Values
             '
             If MyXML Is Nothing = False Then
-                ' Cases 6, 7 and 8 and the low-wave adjustment write to MyXML without a Nothing
-                ' check, so those paths need a report object.
+                ' Cases 6 and 7 write to MyXML without a Nothing check, so those paths need a
+                ' report object.
                 MyXML.Add_SimpleEqual(GREEK_BETA, "", Math.Round(BETA, 3), " deg wall angle")
                 MyXML.Add_SimpleEqual("d", "water", Math.Round(d, 3), DS.ProjectInfo.UnitL)
             End If
@@ -117,11 +117,10 @@ Partial Module MOD_WavePressures
                         X_singular2 = X
                         X = X - Xnear * Lwave
                         X = Math.Max(X, S.SurfaceL(0).X)
-                        ' The front point is offset 5 Hs, not 5 wave lengths, from the already
-                        ' clamped far point, and it is not clamped itself. Example: wall X = 0 and
-                        ' Lwave = 20 give X = -50; if SurfaceL(0).X = -30, X becomes -30, and Hs =
-                        ' 2 gives X_singular2 = -40.
-                        X_singular2 = X - Xfar * Hs
+                        ' The front point is offset 5 Hs, not 5 wave lengths, from the wall, and
+                        ' it is not clamped. Example: wall X = 0 and Lwave = 20 give X = -50; if
+                        ' SurfaceL(0).X = -30, X becomes -30, and Hs = 2 gives X_singular2 = -10.
+                        X_singular2 = X_singular2 - Xfar * Hs
                     Else
                         ' The landward side measures from the first right surface point, not from
                         ' the wall X.
@@ -250,7 +249,7 @@ Partial Module MOD_WavePressures
                         ' GetRightXLimit, not to the last point's X.
                         slope = Math.Abs(S.SurfaceR(S.SurfaceR.GetUpperBound(0)).Y - S.SurfaceR(S.SurfaceR.GetUpperBound(0) - 1).Y) / (S.GetRightXLimit - S.SurfaceR(S.SurfaceR.GetUpperBound(0) - 1).X)
                     End If
-                    MyXML.Add_SimpleEqual("Slope", "surface", Math.Round(slope, 3), " (i.e. Delta EL/Delta X ratio)")
+                    If MyXML Is Nothing = False Then MyXML.Add_SimpleEqual("Slope", "surface", Math.Round(slope, 3), " (i.e. Delta EL/Delta X ratio)")
                     ' Qwh uses Hsi while n_star below uses Hincident.
                     Dim Qwh As Double = Qwh_Allsop(slope, GammaW, Hsi, d, MyXML)
                     Dim Hincident As Double = Return_Hinc(MyXML, DS.ProjectInfo)
@@ -424,7 +423,7 @@ Partial Module MOD_WavePressures
                         MyXML.Add_TwoParameterAdd("EL", "wave.top", "EL", "water", "n", "*", Math.Round(EL_TOP, 3), DS.ProjectInfo.UnitL)
                         MyXML.Add_TwoParameterAdd("EL", "wave.p.max", "EL", "water", "0.2 H", "mo", Math.Round(EL_MAX, 3), DS.ProjectInfo.UnitL)
                         MyXML.Add_SimpleEqual("C", "p", Math.Round(CP, 3), " According to ASCE 7-16 Risk category")
-                        MyXML.Add_SimpleEqual("L", "wave", Math.Round(Lwave, 3), DS.ProjectInfo.UnitL)
+                        MyXML.Add_SimpleEqual("L", "wave", Math.Round(dWaveLength, 3), DS.ProjectInfo.UnitL)
                         MyXML.Add_SimpleEqual("p", "1.max", "(0.6 + 0.5 ((4 " & GREEK_PI & "  d.water/Lwave) / (sinh(4 " & GREEK_PI & " d.water/Lwave)))^2 + a*) Hs  gwater =" & Math.Round(p1_max, DS.ProjectInfo.RoundF + 1), DS.ProjectInfo.UnitS & " EQ. 5.4-9")
                         MyXML.Add_FractionOneByTwo("p", "2.bot", "p", "1.max", "", "cosh(2 " & GREEK_PI & " d", "water", "", "/Lwave)", "", "", Math.Round(p2_bot, DS.ProjectInfo.RoundF + 1), DS.ProjectInfo.UnitS & " EQ. 5.4-11")
                         MyXML.Add_TwoParameterMultiply("p", "u.base", " ", "", "p", "2.bot", Math.Round(pu_base, DS.ProjectInfo.RoundF + 1), DS.ProjectInfo.UnitS & " base pressure")
@@ -470,7 +469,7 @@ Partial Module MOD_WavePressures
                 ' This runs after the landward substitution, so with both options on the factor
                 ' scales p2_bot. Example: p2_bot = 20 and a factor of 0.5 give 10.
                 pu_base_seaward = pu_base_seaward * lowWaveAdjust
-                MyXML.Add_TwoParameterMultiply("p", "u.base.seaward", Math.Round(lowWaveAdjust, 3), "", "p", "u.base.seaward", Math.Round(pu_base_seaward, DS.ProjectInfo.RoundF + 1), DS.ProjectInfo.UnitS & " base pressure for seaward adjusted times user factor.")
+                If MyXML Is Nothing = False Then MyXML.Add_TwoParameterMultiply("p", "u.base.seaward", Math.Round(lowWaveAdjust, 3), "", "p", "u.base.seaward", Math.Round(pu_base_seaward, DS.ProjectInfo.RoundF + 1), DS.ProjectInfo.UnitS & " base pressure for seaward adjusted times user factor.")
             End If
 
         End Sub
