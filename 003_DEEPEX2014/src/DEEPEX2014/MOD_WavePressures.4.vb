@@ -175,7 +175,7 @@ Partial Module MOD_WavePressures
                     Return Hs
                 Case DesignWaveOption.UserInput
                     If MyXML IsNot Nothing Then
-                        MyXML.Add_TwoParameterMultiply("H", "inc", "1", "", "H", "user", Round(Hs, 3), MyI.UnitL & " from user value")
+                        MyXML.Add_TwoParameterMultiply("H", "inc", "1", "", "H", "user", Round(HincDefault, 3), MyI.UnitL & " from user value")
                     End If
                     Return HincDefault
                 ' Option 4 scales Hs by 1.5.
@@ -294,7 +294,7 @@ Partial Module MOD_WavePressures
                 Else
                     Xtoe = ST.GetRightXLimit
                     Width = Xtoe - ST.SurfaceR(0).X
-                    BermHeight = ST.GetRightLimitEL - ST.SurfaceR(0).Y
+                    BermHeight = ST.SurfaceR(0).Y - ST.GetRightLimitEL
                 End If
             Else 'there is a toe
                 Xtoe = ReturnToeLocationX(ST, MySide, yToe, MyI)
@@ -344,6 +344,7 @@ Partial Module MOD_WavePressures
                 Next i
             Else
                 yBASE = ST.GetRightLimitEL
+                xBase = ST.GetRightXLimit
                 For i = ST.SurfaceR.GetUpperBound(0) - 1 To 0 Step -1
                     If ST.SurfaceR(i).Y <= yBASE + MyTolerance Then
                         xBase = ST.SurfaceR(i).X
