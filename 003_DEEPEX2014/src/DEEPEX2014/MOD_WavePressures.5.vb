@@ -128,7 +128,7 @@ Partial Module MOD_WavePressures
 							Else
 								Debug.Print("ffs")
 							End If
-						ElseIf Hsstar > 0.6 Then
+						ElseIf Hsstar >= 0.6 Then
 							MyXML.Add_SimpleText("Hs* Is greater than  0.6, classify waves as broken.")
 							Return cBROKEN
 						Else
