@@ -32,7 +32,7 @@ Partial Module MOD_WavePressures
             B = Return_BermHeightAndBaseWidth(S1, MySIDE, BtopB, bB, BbaseB, DS.ProjectInfo)
             MyXML.Add_SimpleEqual("B", "b.base", Math.Round(BtopB, 3), DS.ProjectInfo.UnitL & " berm width at base")
             MyXML.Add_SimpleEqual("B", "b.top", Math.Round(BbaseB, 3), DS.ProjectInfo.UnitL & " top berm width")
-            MyXML.Add_SimpleEqual("h", "b", Math.Round(BbaseB, 3), DS.ProjectInfo.UnitL & " berm height")
+            MyXML.Add_SimpleEqual("h", "b", Math.Round(B, 3), DS.ProjectInfo.UnitL & " berm height")
             Dim Bavg As Double = 0.5 * (BbaseB + BtopB)
             MyXML.Add_FractionTwoByOne("B", "eq", "B", "b.base", "", "B", "b.top", "", "2", "", "", Math.Round(Bavg, 3), DS.ProjectInfo.UnitL & " average berm widht")
             ' This Rc is water level minus the general surface at berm height bB. It feeds Rat1
@@ -143,12 +143,12 @@ Partial Module MOD_WavePressures
                     Else
                         MyXML.Add_SimpleText("rat.1 is greater than 0.6 treat as composite wall (shape)")
                         ' Example: Rc 3, dFloor 2, Hmo 2, L 30 gives 6/60 = 0.1, below 0.65, so
-                        ' Eq. 6-50 is chosen.
+                        ' Eq. 6-53 or 6-54 is chosen.
                         Dim v2 As Double = Rc * dFloor / (Hmo * L)
                         MyXML.Add_FractionTwoByTwo("v", "2", "h", "s.water", "", "d", "f", "", "H", "mo", "", "L", "", "", Math.Round(v2, 3), " ")
-                        If v2 < 0.65 Then
+                        If v2 >= 0.65 Then
                             EqUsed = 3
-                            MyXML.Add_SimpleText("v2 is smaller than 0.65, use Eq. 6-50.")
+                            MyXML.Add_SimpleText("v2= 0.65 or greater, use Eq. 6-50.")
                         Else
 
                             If Rat < 1.35 Then
