@@ -195,9 +195,10 @@ Partial Module MOD_WavePressures
                                         "Only pulsating pressures are examined per user selection:")
                                 Case 2
                                     ' rat2 is clamped to the range 0 to 1. For example, 30 percent
-                                    ' gives 0.7, 150 gives 0 and -20 gives 1. rat is not changed
-                                    ' in this mode.
-                                    rat2 = Math.Min(Math.Max(1.0# - WaveRunup_MartinsMode_PulsatingPercent / 100.0#, 0.0#), 1.0#)
+                                    ' gives 0.3, 150 gives 1 and -20 gives 0. rat is the remainder
+                                    ' 1 - rat2 in this mode.
+                                    rat2 = Math.Min(Math.Max(WaveRunup_MartinsMode_PulsatingPercent / 100.0#, 0.0#), 1.0#)
+                                    rat = 1.0# - rat2
                                     If Not MyXML Is Nothing Then MyXML.Add_SimpleEqual("Ratio of pulsating pressures rat",
                                                                                        "pulse", Math.Round(rat2, 3),
                                                                                        " for interpolating between impact and pulsating values")
@@ -254,7 +255,7 @@ Partial Module MOD_WavePressures
                                 Else
                                     If rat > 0 Then
                                         ApplyTwoStepWavePressuresRight(MyN, wres, Bwall, Bsur, ST.WallBottomActive,
-                                                                                            Pwater, bur)
+                                                                                            Pwater * rat, bur * rat)
                                         If Not MyXML Is Nothing Then MyXML.Add_SimpleEqual("rat", "impact",
                                                                                            Math.Round(rat, 3),
                                                                                            " ratio for impact pressures on left side")
