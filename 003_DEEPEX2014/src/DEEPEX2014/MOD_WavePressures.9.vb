@@ -20,11 +20,11 @@ Partial Module MOD_WavePressures
             If MyXML IsNot Nothing Then MyXML.Add_FractionSimple("T", "m1_0", "T", "p", "1.1", "", CStr(Math.Round(Tm1_0, 3)), "sec approximate")
             'Get berm dimensions, etc for water side
             Try
-                ' Any exception here is ignored, so berm_dim keeps the value passed in by the
-                ' caller.
+                ' Any exception here is passed on to the caller, so no runup is computed from an
+                ' unset berm_dim.
                 berm_dim = WaveRunUpSetBermDimensions(ST, g, MyWaveSide, Hmo, Tm1_0, DS.ProjectInfo, MyXML)
             Catch ex As Exception
-
+                Throw
             End Try
             ' The starting runup guess for the iteration is 1.5·Hmo, for example 3.0 for Hmo =
             ' 2.0. The unbermed branch also passes it as R.
@@ -202,7 +202,7 @@ Partial Module MOD_WavePressures
                     If myxml IsNot Nothing Then myxml.Add_TwoParameterMultiply("H", "des", " ", "", "H", "s", Math.Round(Hs, 3), " according to Allsop 1981")
                     Return Hs
                 Case WAVEPRESSURE_WAVERUNUPMETHOD.WaveRunup_TAW2002a
-                    If myxml IsNot Nothing Then myxml.Add_TwoParameterMultiply("H", "des", " ", "", "H", "mo", Math.Round(Hs, 3), " according to TAW 2002a")
+                    If myxml IsNot Nothing Then myxml.Add_TwoParameterMultiply("H", "des", " ", "", "H", "mo", Math.Round(Hmo, 3), " according to TAW 2002a")
                     Return Hmo
                 Case WAVEPRESSURE_WAVERUNUPMETHOD.WaveRunUpRock
                     If myxml IsNot Nothing Then myxml.Add_TwoParameterMultiply("H", "des", " ", "", "H", "s", Math.Round(Hs, 3), " according to Rock manual for rough slopes-explicit equations")
