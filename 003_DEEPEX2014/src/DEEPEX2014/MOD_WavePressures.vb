@@ -331,7 +331,7 @@ Partial Public Module MOD_WavePressures
                 Case Hdesign_Hs
                     output = "Use Hs= "
                 Case Hdesign_ASCE722
-                    output = "ASCE7-22 1.5 Hs"
+                    output = "ASCE7-22 1.5 Hs= "
             End Select
             ' CStr follows the current culture, so the decimal separator in the label can vary
             ' between machines.
