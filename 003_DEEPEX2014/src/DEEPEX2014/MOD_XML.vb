@@ -514,6 +514,7 @@ Module MOD_XML
                     End If
                 Case "Point"
                     i += 1
+                    s(i) = New NODE
                     For Each xP As Xml.XmlNode In xL.ChildNodes
                         Select Case xP.LocalName
                             Case "NAME"
