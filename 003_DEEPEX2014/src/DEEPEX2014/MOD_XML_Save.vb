@@ -59,6 +59,19 @@ Module MOD_XML_Save
                 ExtrudedStructure.SaveXMLFileBroken(NewMyFile1, "Structures", "DEEPEXSTR", Now.ToString, "", P3.ExtrudedStructures)
 
 
+            Else
+                ' Only the structure files of an earlier save are removed; the folder and any
+                ' other files in it stay.
+                Try
+                    Dim OldStructuresFolder As String = myFile1.Substring(0, myFile1.Length - 5)
+                    If My.Computer.FileSystem.DirectoryExists(OldStructuresFolder) = True Then
+                        For Each oFileInfo As IO.FileInfo In New IO.DirectoryInfo(OldStructuresFolder).GetFiles("*.DEEPEXSTR")
+                            oFileInfo.Delete()
+                        Next
+                    End If
+                Catch ex As Exception
+
+                End Try
             End If
 
         End Sub
