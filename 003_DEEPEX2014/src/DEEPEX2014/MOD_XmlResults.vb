@@ -1341,7 +1341,7 @@ Public Module MOD_XmlResults
             If VAL1sub <> "" Then H = H & "<s v='" & VAL1sub & "'/>"
             ' Same bracket pattern as the builder above. The square bracket closes in the result
             ' cell, and EXPout follows the round bracket around the fraction.
-            H = H & "<x v='" & SIGN & " " & VAL2 & "'/>"
+            H = H & "<x v='" & SIGN & " [" & VAL2 & "'/>"
             If VAL2sub <> "" Then H = H & "<s v='" & VAL2sub & "'/>"
             H = H & "<x v=' ('/>"
             H = H & "</c>"
@@ -1665,7 +1665,8 @@ Public Module MOD_XmlResults
             H = H & "<c><x v='(" & VAL2 & "'/>"
             If VAL2sub <> "" Then H = H & "<s v='" & VAL2sub & "'/>"
             H = H & "<x v='" & Sign2 & " " & VAL3 & " '/>"
-            If VAL3sub <> "" Then H = H & "<s v='" & VAL3sub & ")'/>"
+            If VAL3sub <> "" Then H = H & "<s v='" & VAL3sub & "'/>"
+            H = H & "<x v=')'/>"
             H = H & "</c>"
             H = H & "<c><x v='= " & MyVAL & " " & ENDnote & "'/></c></row>"
             MyRow.Add(H)
