@@ -165,7 +165,7 @@ Module MOD_YIELDPOINT
         ''' </summary>
         Public Shared Function ParseDoubleAttribute(ByRef val As String, ByVal InitVal As Double) As Double
 
-            ' Returning InitVal is the result for the Exit Function path only.
+            ' InitVal is returned when the attribute is empty or not a valid number.
             ParseDoubleAttribute = InitVal
 
             If val = "" Then Exit Function
@@ -174,18 +174,18 @@ Module MOD_YIELDPOINT
             Catch ex As Exception
             End Try
 
-            Return Nothing
+            Return InitVal
         End Function
 
 
         Public Shared Function ParseYieldPointDate(ByRef val As String) As Date
-            Dim resultDate As Date
+            Dim resultDate, parsedDate As Date
             resultDate = Today
             Try
                 ' The service sends dates as "yyyy-MM-dd HH:mm:ss" with a 24-hour clock. This is
                 ' the same pattern ConcertDateToYieldPointFormatString produces.
-                If Date.TryParseExact(val, "yyyy-MM-dd HH:mm:ss", Nothing, System.Globalization.DateTimeStyles.None, resultDate) Then
-                    Return resultDate
+                If Date.TryParseExact(val, "yyyy-MM-dd HH:mm:ss", Nothing, System.Globalization.DateTimeStyles.None, parsedDate) Then
+                    Return parsedDate
                 End If
             Catch ex As Exception
             End Try
