@@ -41,6 +41,7 @@ Partial Public Class DesignSection
     ''' </summary>
     Public Sub Generate_AssumptionsQuickTable(ByRef S(,) As String, ByRef MyN As Integer, ByRef ST As Stage, ByRef GWT As GroundWater, ByRef MyI As ProjectInformation, ByRef MyFont As Drawing.Font, ByRef P3 As Project3D_Deep)
         Dim myBrush = New SolidBrush(Color.Black)
+        myBrush.Dispose()
         Dim extCase As String
         Dim myString As String
         Dim TableTITLE As String = ""
@@ -248,9 +249,9 @@ Partial Public Class DesignSection
                             byY += 1
                         End If
                     End If
-                    If Staging(1).S(MyN).UseBaseResistanceInToeFS Then byY += 1
                 End If
             End If
+            If UseRightWall = True Then If Staging(1).S(MyN).UseBaseResistanceInToeFS Then byY += 1
             If ST.WallBeamAnalysisType = 3 Then
                 If ST.CALTRANS_Settings.OptModifyWL2 = False Then
                     If ST.WallBeam_NegativeMomentPercent > 0 Then byY += 1
