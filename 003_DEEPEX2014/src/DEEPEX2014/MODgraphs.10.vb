@@ -73,15 +73,14 @@ Partial Module MODgraphs
         MinorPen = MyG.MinorGridPenX
 
         '-------Disegno gli assi
-        If MyG.ReverseX = False Then
+        ' With ReverseX, Xmax sits at Xo and Xmin at the far end of the axis.
             Xo1 = CInt(Xo)
             Yo1 = Yo
             Xo2 = CInt(Xo1 + Abs(MyG.Xmax - MyG.Xmin) * ScalX)
             Yo2 = Yo
             ' Far end of the vertical gridlines; with a negative ScalY it lies above Yo.
             Ymax1 = CInt(Yo + Abs(MyG.Ymax - MyG.Ymin) * ScalY)
-            ' Xmax1 is set only here, and the horizontal Y gridlines below run to it. When
-            ' ReverseX is True it stays 0.
+            ' Xmax1 is set only here, and the horizontal Y gridlines below run to it.
             Xmax1 = CInt(Xo1 + Abs(MyG.Xmax - MyG.Xmin) * ScalX)
             g.DrawLine(MyPen, Xo1, Yo1, Xo2, Yo2)
             If MyG.ReverseY = False Then
@@ -96,11 +95,10 @@ Partial Module MODgraphs
             Xval = MyG.Xmin
             Xpos1 = CInt(Xo)
             ' Ticks point into the plot: downward when the plot lies below the axis (ReverseY),
-            ' upward otherwise. Minor tick length is half of TickSizeX in the first case and
-            ' TickSizeXmin in the second.
+            ' upward otherwise. Minor tick length is TickSizeXmin in both cases.
             If MyG.ReverseY Then
                 Yo2 = Yo + MyG.TickSizeX
-                iys = CInt(Yo + MyG.TickSizeX / 2)
+                iys = CInt(Yo + MyG.TickSizeXmin)
             Else
                 Yo2 = Yo - MyG.TickSizeX
                 iys = Yo - MyG.TickSizeXmin
@@ -109,7 +107,7 @@ Partial Module MODgraphs
             ' MajorGridX must be positive; with 0 the loop never ends. Accumulated Double steps
             ' can land just past Xmax and drop the last tick.
             For Xgrid = MyG.Xmin To MyG.Xmax Step MyG.MajorGridX
-                Xpos1 = CInt(Xo + (Xgrid - MyG.Xmin) * ScalX)
+                Xpos1 = XposRECTGR(MyG, Xo, Xgrid, ScalX)
                 If MyG.UseMajorTickX Then
                     g.DrawLine(MyPen, Xpos1, Yo1, Xpos1, Yo2)
                 End If
@@ -135,7 +133,7 @@ Partial Module MODgraphs
                     ' 2 give Xgrid+2, +4, +6 and +8. The Xsub check below drops those past Xmax in
                     ' the last interval.
                     For Xsub = Xgrid + MyG.MinorGridX To Xgrid + MyG.MajorGridX - MyG.MinorGridX Step MyG.MinorGridX
-                        Xpos1 = CInt(Xo + (Xsub - MyG.Xmin) * ScalX)
+                        Xpos1 = XposRECTGR(MyG, Xo, Xsub, ScalX)
                         If Xsub <= MyG.Xmax Then
                             g.DrawLine(MyPen, Xpos1, Yo1, Xpos1, iys)
                         End If
@@ -143,14 +141,13 @@ Partial Module MODgraphs
                 End If
                 If MyG.UseMinorGridX And Xgrid < MyG.Xmax Then
                     For Xsub = Xgrid + MyG.MinorGridX To Xgrid + MyG.MajorGridX - MyG.MinorGridX Step MyG.MinorGridX
-                        Xpos1 = CInt(Xo + (Xsub - MyG.Xmin) * ScalX)
+                        Xpos1 = XposRECTGR(MyG, Xo, Xsub, ScalX)
                         If Xsub <= MyG.Xmax Then
                             g.DrawLine(MinorPen, Xpos1, Yo1, Xpos1, Ymax1)
                         End If
                     Next
                 End If
             Next
-        End If
 
         '----------asse Y ReverseY=True
         MyPen = MyG.YaxisPen
@@ -284,6 +281,13 @@ Partial Module MODgraphs
         End If
     End Sub
 
+    Private Function XposRECTGR(ByRef MyG As GraphSetting, ByVal Xo As Double, ByVal Xv As Double, ByVal ScalX As Double) As Integer
+        If MyG.ReverseX Then
+            Return CInt(Xo + (MyG.Xmax - Xv) * ScalX)
+        End If
+        Return CInt(Xo + (Xv - MyG.Xmin) * ScalX)
+    End Function
+
     ''' <summary>
     ''' Draws one data point as a marker, with optional value labels.
     ''' </summary>
@@ -351,8 +355,8 @@ Partial Module MODgraphs
                 ' above.
                 MyPen = MyD1.MyPen
 
-                ' Any exception in this Try block is swallowed. The shape drawing after it then
-                ' uses whatever Xnewo and Ynewo hold, or 0 if they were never assigned.
+                ' Any exception in this Try block is swallowed, and the shape drawing after it is
+                ' then skipped.
                 Xnewo = CInt(Xo + (Xval - XvalInizialew) * XnewPosizione * MyScalX)
                 Ynewo = CInt(Yo + (Yval - YvalInizialew) * YnewPosizione * ScalY)
 
@@ -361,6 +365,7 @@ Partial Module MODgraphs
 
                 If MyD1.MarkStyle > 0 Then
                     DrawMarkGR(g, MyWidth, MyHeight, Xnewo, Ynewo, MyD1)
+                    MarkType = 0
                 End If
 
                 'Scrivo valori se richiesto
@@ -388,7 +393,7 @@ Partial Module MODgraphs
                 End If
 
             Catch ex As Exception
-
+                MarkType = 0
             End Try
 
             ' MarkType codes: 0 none, 1 plus, 2 X, 3 square, 4 circle, 5 triangle.
@@ -534,7 +539,10 @@ Partial Module MODgraphs
                 Catch g_ex As Exception
                     MyString = g_ex.ToString
                 End Try
+                Myline.Dispose()
         End Select
+        MyPen.Dispose()
+        MyBrush.Dispose()
     End Sub
 
     ''' <summary>
@@ -663,7 +671,7 @@ Partial Module MODgraphs
             ' Case 0 and Case 3 both place the box at the right edge. Case 3 puts it just above Yo
             ' when Y is not reversed, or 60 px above the bottom when it is.
             Case 0
-                Xo_legend = Xo + MyWidth - Lunghezza - 10
+                Xo_legend = MyWidth - Lunghezza - 10
                 If MyG.ReverseY Then
                     Yo_legend = Yo + 60
                 Else
@@ -676,7 +684,7 @@ Partial Module MODgraphs
             Case 2
 
             Case 3
-                Xo_legend = Xo + MyWidth - Lunghezza - 10
+                Xo_legend = MyWidth - Lunghezza - 10
                 If MyG.ReverseY Then
                     Yo_legend = MyHeight - 60 - BoxHeight
                 Else
