@@ -178,6 +178,9 @@ Partial Module MODgraphs
 
         End If
 
+        myPen.Dispose()
+        SB.Dispose()
+
     End Sub
 
     Public Sub Draw_Arrow_From(ByRef g As Graphics, ByRef MyArrowSize As Integer, ByRef x0 As Double, ByRef y0 As Double, ByRef L As Double, ByRef THETArad As Double, ByRef VAL As String, ByRef ShowVAL As Boolean, ByRef MyPen As Pen, ByRef MyF As Font)
@@ -321,15 +324,15 @@ Partial Module MODgraphs
 
                 FLAGMAX = False
                 FLAGMIN = False
-                nMAX = 0
+                nMAX = -1
                 xVALmax = Nothing
 
-                nMIN = 0
+                nMIN = -1
                 xVALmin = Nothing
 
                 ' The loop runs to nData inclusive, so Xval and Yval need nData + 1 elements.
                 ' xVALmax and xVALmin start at 0 (Nothing for a Double). So nMAX is set only when
-                ' some X is above 0, and nMIN only when some X is below 0; otherwise both stay 0.
+                ' some X is above 0, and nMIN only when some X is below 0; otherwise both stay -1.
                 For i As Integer = 0 To nData
 
                     If Xval(i) > xVALmax Then
@@ -432,6 +435,9 @@ Partial Module MODgraphs
             End With
         Catch ex As Exception
         End Try
+
+        MyFont.Dispose()
+        SB.Dispose()
 
     End Sub
 
@@ -640,6 +646,8 @@ Partial Module MODgraphs
 
             If MyPath.IsOutlineVisible(Xcur, Ycur, MyPen) Then
                 DetectDataSeries = True
+                MyPath.Dispose()
+                MyPen.Dispose()
                 Exit Function
             End If
             Xi1 = Xi2
@@ -650,6 +658,8 @@ Partial Module MODgraphs
         Next
 
         DetectDataSeries = False
+        MyPath.Dispose()
+        MyPen.Dispose()
 
     End Function
 
