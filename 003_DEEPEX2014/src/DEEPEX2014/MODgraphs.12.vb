@@ -237,8 +237,8 @@ Partial Module MODgraphs
         ' colour is in use.
         If MyD.UseBackColor = True Then MyF.CHK_NoBackColor.Checked = False Else MyF.CHK_NoBackColor.Checked = True
         MyF.BTN_MarkBackColor.Enabled = MyD.UseBackColor
-        ' Marker codes 4 and 5 both select RB_MarkCircle. When the form is read back, the later
-        ' check sets 5, so a series with code 4 returns as 5.
+        ' Marker codes 4 and 5 both select RB_MarkCircle. When the form is read back, a series
+        ' that had code 5 keeps it, and any other series gets 4 (circle).
         Select Case MyD.MarkStyle
             Case = 0 : MyF.RB_MarkNone.Checked = True
             Case = 1 : MyF.RB_MarkCross.Checked = True
@@ -283,7 +283,7 @@ Partial Module MODgraphs
         If MyF.RB_MarkX.Checked = True Then myMarker = 2
         If MyF.RB_MarkRect.Checked = True Then myMarker = 3
         If MyF.RB_MarkCircle.Checked = True Then myMarker = 4
-        If MyF.RB_MarkCircle.Checked = True Then myMarker = 5
+        If MyF.RB_MarkCircle.Checked = True AndAlso MyD.MarkStyle = 5 Then myMarker = 5
         MyD.MarkStyle = myMarker
         MyD.ShowXvalues = MyF.CHK_ShowXval.Checked
         MyD.ShowYvalues = MyF.CHK_ShowYval.Checked
@@ -361,6 +361,7 @@ Partial Module MODgraphs
             Else
                 G.DrawString(MyG.Xtitle, F, MyB, (((X1 + X2) / 2) - (MyG.Xtitle.Length * 3)), (Y1 - 40))
             End If
+            F.Dispose()
             F = New Font("Arial", 10, FontStyle.Regular)
             V = MyG.Xmin
             XX = Xo
@@ -368,7 +369,7 @@ Partial Module MODgraphs
             ' above it otherwise.
             If MyG.ReverseY = True Then
                 Y2 = Yo + MyG.TickSizeX
-                YY1 = Yo + MyG.TickSizeX / 2
+                YY1 = Yo + MyG.TickSizeXmin
             Else
                 Y2 = Yo - MyG.TickSizeX
                 YY1 = Yo - MyG.TickSizeXmin
@@ -436,6 +437,7 @@ Partial Module MODgraphs
             If MyG.UseMajorGridY = True Then
                 G.DrawLine(Yax, XX3, Y11, XX3, Y13)
             End If
+            F.Dispose()
             F = New Font("Arial", 12, FontStyle.Bold)
             ' Splits the title at the first "(" so that the unit sits on a second line. For
             ' example, "Depth (m)" becomes "Depth " and "(m)". A "(" at position 0 is not split.
@@ -450,6 +452,7 @@ Partial Module MODgraphs
             G.DrawString(MyFn, F, MyB, X11 - 55, ((Y11 + Y13) / 2))
             V = MyG.Ymax
             YY = Yo
+            F.Dispose()
             F = New Font("Arial", 10, FontStyle.Regular)
             X13 = Xo + MyG.TickSizeY
             XX3 = Xo + MyG.TickSizeYmin
@@ -477,7 +480,9 @@ Partial Module MODgraphs
                     If i > MyG.Ymin Then
                         For iMinor = i - MyG.MinorGridY To i - MyG.MajorGridY + MyG.MinorGridY Step -MyG.MinorGridY
                             YY = Yo + (MyG.Ymax - iMinor) * ScaleY
-                            G.DrawLine(Yax, X11, YY, XX3, YY)
+                            If iMinor >= MyG.Ymin Then
+                                G.DrawLine(Yax, X11, YY, XX3, YY)
+                            End If
                         Next
                     End If
                 End If
@@ -485,7 +490,9 @@ Partial Module MODgraphs
                     If i > MyG.Ymin Then
                         For iMinor = i - MyG.MinorGridY To i - MyG.MajorGridY + MyG.MinorGridY Step -MyG.MinorGridY
                             YY = Yo + (MyG.Ymax - iMinor) * ScaleY
-                            G.DrawLine(Yminor, X11, YY, XX2, YY)
+                            If iMinor >= MyG.Ymin Then
+                                G.DrawLine(Yminor, X11, YY, XX2, YY)
+                            End If
                         Next
                     End If
                 End If
@@ -503,6 +510,7 @@ Partial Module MODgraphs
             If MyG.UseMajorGridY = True Then
                 G.DrawLine(Yax, XX3, Y11, XX3, Y13)
             End If
+            F.Dispose()
             F = New Font("Arial", 12, FontStyle.Bold)
             idxDim = MyG.Ytitle.IndexOf("(")
             If idxDim > 0 Then
@@ -515,6 +523,7 @@ Partial Module MODgraphs
             G.DrawString(MyFn, F, MyB, X11 - 55, ((Y11 + Y13) / 2))
             V = MyG.Ymax
             YY = Yo
+            F.Dispose()
             F = New Font("Arial", 10, FontStyle.Regular)
             X13 = Xo + MyG.TickSizeY
             XX3 = Xo + MyG.TickSizeYmin
@@ -538,7 +547,9 @@ Partial Module MODgraphs
                     If i > MyG.Ymin Then
                         For iMinor = i - MyG.MinorGridY To i - MyG.MajorGridY + MyG.MinorGridY Step -MyG.MinorGridY
                             YY = Yo + (iMinor - MyG.Ymin) * ScaleY
-                            G.DrawLine(Yax, X11, YY, XX3, YY)
+                            If iMinor >= MyG.Ymin Then
+                                G.DrawLine(Yax, X11, YY, XX3, YY)
+                            End If
                         Next
                     End If
                 End If
@@ -546,12 +557,16 @@ Partial Module MODgraphs
                     If i > MyG.Ymin Then
                         For iMinor = i - MyG.MinorGridY To i - MyG.MajorGridY + MyG.MinorGridY Step -MyG.MinorGridY
                             YY = Yo + (iMinor - MyG.Ymin) * ScaleY
-                            G.DrawLine(Yminor, X11, YY, XX2, YY)
+                            If iMinor >= MyG.Ymin Then
+                                G.DrawLine(Yminor, X11, YY, XX2, YY)
+                            End If
                         Next
                     End If
                 End If
             Next
         End If
+        F.Dispose()
+        MyB.Dispose()
     End Sub
 
 End Module
