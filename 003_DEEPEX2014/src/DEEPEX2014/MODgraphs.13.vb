@@ -46,6 +46,7 @@ Partial Module MODgraphs
         Dim Xpen = MyG.XaxisPen
         Dim XGridPen = MyG.MajorGridPenX
         Dim XminorGridPen = MyG.MinorGridPenX
+        Xp = CInt(Xo + Math.Abs(MyG.Xmax - MyG.Xmin) * Xscale1)
         ' The X axis, its ticks and its grid are drawn only when ReverseX is False. They run along
         ' Yo from Xo to the Xmax position.
         If MyG.ReverseX = False Then
@@ -66,7 +67,7 @@ Partial Module MODgraphs
                 ' Ticks point toward the plot area, down the page with ReverseY and up otherwise.
                 ' Tick labels go on the opposite side.
                 Ys = Yo + MyG.TickSizeX
-                Ys2 = CInt(Yo + MyG.TickSizeX / 2.0)
+                Ys2 = Yo + MyG.TickSizeXmin
             Else
                 Ys = Yo - MyG.TickSizeX
                 Ys2 = Yo - MyG.TickSizeXmin
@@ -135,8 +136,8 @@ Partial Module MODgraphs
                 ' With ReverseY, Ymax is at Yo and lower values go down the page.
                 Ym = CInt(pose + (MyG.Ymax - Y) * Yscale1)
                 If MyG.UseMajorTickY Then target.DrawLine(Xpen, pos, Ym, Xf, Ym)
-                ' Xp, the right end of the X axis, is set only in the ReverseX = False branch
-                ' above. The Y grid lines run from the axis to it.
+                ' Xp, the right end of the X axis, is set before the X axis block above. The Y
+                ' grid lines run from the axis to it.
                 If MyG.UseMajorGridY Then target.DrawLine(XGridPen, pos, Ym, Xp, Ym)
                 If (MyG.UseMajorTickY Or MyG.UseMajorGridY) Then
                     LaText = Math.Round(Y, 2)
@@ -150,13 +151,13 @@ Partial Module MODgraphs
                 If (MyG.UseMinorTickY And Y > MyG.Ymin) Then
                     For Y2 = Y - MyG.MinorGridY To Y - MyG.MajorGridY + MyG.MinorGridY Step -MyG.MinorGridY
                         Ym = CInt(pose + (MyG.Ymax - Y2) * Yscale1)
-                        target.DrawLine(Xpen, pos, Ym, Xm, Ym)
+                        If (Y2 >= MyG.Ymin) Then target.DrawLine(Xpen, pos, Ym, Xm, Ym)
                     Next Y2
                 End If
                 If (MyG.UseMinorGridY And Y > MyG.Ymin) Then
                     For Y2 = Y - MyG.MinorGridY To Y - MyG.MajorGridY + MyG.MinorGridY Step -MyG.MinorGridY
                         Ym = CInt(pose + (MyG.Ymax - Y2) * Yscale1)
-                        target.DrawLine(XminorGridPen, pos, Ym, Xp, Ym)
+                        If (Y2 >= MyG.Ymin) Then target.DrawLine(XminorGridPen, pos, Ym, Xp, Ym)
                     Next Y2
                 End If
             Next Y
@@ -201,13 +202,13 @@ Partial Module MODgraphs
                 If (MyG.UseMinorTickY And Y > MyG.Ymin) Then
                     For Y2 = Y - MyG.MinorGridY To Y - MyG.MajorGridY + MyG.MinorGridY Step -MyG.MinorGridY
                         Ym = CInt(pose + (Y2 - MyG.Ymin) * Yscale1)
-                        target.DrawLine(Xpen, pos, Ym, Xm, Ym)
+                        If (Y2 >= MyG.Ymin) Then target.DrawLine(Xpen, pos, Ym, Xm, Ym)
                     Next Y2
                 End If
                 If (MyG.UseMinorGridY And Y > MyG.Ymin) Then
                     For Y2 = Y - MyG.MinorGridY To Y - MyG.MajorGridY + MyG.MinorGridY Step -MyG.MinorGridY
                         Ym = CInt(pose + (Y2 - MyG.Ymin) * Yscale1)
-                        target.DrawLine(XminorGridPen, pos, Ym, Xp, Ym)
+                        If (Y2 >= MyG.Ymin) Then target.DrawLine(XminorGridPen, pos, Ym, Xp, Ym)
                     Next Y2
                 End If
             Next Y
@@ -239,6 +240,13 @@ Partial Module MODgraphs
             End If
             If MyG.UseAutoScaleY Then
                 If (MyG.ReverseY = True) Then Yscale1 = (MyHeight - 50) / Math.Abs(MyG.Ymax - MyG.Ymin) Else Yscale1 = -(MyHeight - 50) / Math.Abs(MyG.Ymax - MyG.Ymin)
+                MyG.ScaleY = Yscale1
+            End If
+            If (MyG.UseAutoScaleX Or MyG.UseAutoScaleY) And MyG.LogScaleX = False Then
+                Dim Scale0 As Double = Math.Min(Math.Abs(Xscale1), Math.Abs(Yscale1))
+                Xscale1 = (Scale0 * Xscale1) / Math.Abs(Xscale1)
+                Yscale1 = (Scale0 * Yscale1) / Math.Abs(Yscale1)
+                MyG.ScaleX = Xscale1
                 MyG.ScaleY = Yscale1
             End If
             If MyG.ReverseX = False Then
@@ -390,7 +398,7 @@ Partial Module MODgraphs
         myPen.DashStyle = Drawing2D.DashStyle.Solid
         myPen.Color = MyD1.ForeColor
         Dim x0, y0, x1, y1 As Integer, MarkerStyle As Integer = MyD1.MarkStyle, YT As String
-        Dim Xscale1 As Double, Yscale1 As Double, pos, pose As Integer
+        Dim Xscale1 As Double = MyG.ScaleX, Yscale1 As Double = MyG.ScaleY, pos, pose As Integer
         Dim Ys As Double, Xs As Double
         Dim myfont As New Font("Arial", 8, FontStyle.Regular)
         Dim X0tri, Y0tri As Integer
@@ -455,9 +463,9 @@ Partial Module MODgraphs
                     End If
                 End If
             Catch ex As Exception
+                Exit Sub
             End Try
-            ' This block runs even if the Try above failed, using whatever X0tri and Y0tri hold at
-            ' that point.
+            ' This block runs only when the Try above completed, using the X0tri and Y0tri it set.
             Select Case MarkerStyle
                 Case 0
                     Exit Sub
@@ -529,6 +537,8 @@ Partial Module MODgraphs
         myPen.Color = MyD1.ForeColor
         Select Case MyD1.MarkStyle
             Case 0
+                myPen.Dispose()
+                MyBrush.Dispose()
                 Exit Sub
             Case 1 'plus
                 x0 = CInt(Xo - scale * n / 2)
@@ -571,7 +581,10 @@ Partial Module MODgraphs
                 path.AddLine(x1, y1, x2, y2)
                 If (MyD1.UseBackColor = True) Then target.FillPath(MyBrush, path)
                 target.DrawPath(myPen, path)
+                path.Dispose()
         End Select
+        myPen.Dispose()
+        MyBrush.Dispose()
     End Sub
 
 #End Region
