@@ -285,11 +285,11 @@ Partial Module MODgraphs
             Next
             ' nData is the last index, not a count. The pair (nData - 1, nData) is not checked for
             ' a horizontal run, and the final point is labelled after this loop.
-            For j = 0 To nData - 2
+            For j = 0 To nData - 1
                 If j <> XMAX And j <> XMIN Then  'not min or max
                     ' On a horizontal run (same Y, different X) both ends get their X value: the
                     ' first 14 px above its point, the second 3 px below.
-                    If Yval(j) = Yval(j + 1) And Xval(j) <> Xval(j + 1) Then 'horizontal case
+                    If j < nData - 1 And Yval(j) = Yval(j + 1) And Xval(j) <> Xval(j + 1) Then 'horizontal case
                         Xvalue = Math.Round(Xval(j), RoundDD)
                         ' Non-positive values are shifted left by about 6 px per character so the
                         ' text ends near the point. Positive ones start 10 px to its right.
@@ -298,7 +298,7 @@ Partial Module MODgraphs
                         Yp1 = CInt(Yo + (Yval(j) - ymn) * nCorrxY * ScaleY - 14)
                         g.DrawString(Xvalue, fontNorm, brush1, CSng(Xp1), CSng(Yp1))
                         Yvalue = Math.Round(Xval(j + 1), RoundDD)
-                        If Xval(j + 1) <= 0 Then Xf = -Xvalue.Length * 6 Else If Xval(j + 1) > 0 Then Xf = 10
+                        If Xval(j + 1) <= 0 Then Xf = -Yvalue.Length * 6 Else If Xval(j + 1) > 0 Then Xf = 10
                         Xp2 = CInt(Xo + (Xval(j + 1) - xmn) * nCorrxX * ScaleX + Xf)
                         Yp2 = CInt(Yo + (Yval(j + 1) - ymn) * nCorrxY * ScaleY + 3)
                         g.DrawString(Yvalue, fontNorm, brush1, CSng(Xp2), CSng(Yp2))
@@ -365,22 +365,24 @@ Partial Module MODgraphs
             For i = 0 To nRows ' for each row
                 Try
                     ' About FontSize - 3 px per character, e.g. FontSize 10 and an 8-character
-                    ' cell give 56 px. A Nothing cell throws and sets the running width to 30.
+                    ' cell give 56 px. A Nothing cell throws and keeps the running width at least 30.
                     ' Every column ends at least 35 px wide.
                     CellWidthS(j) = Math.Max(CellWidthS(j), TableS(j, i).Length * (FontSize - 3))
                 Catch ex As Exception
-                    CellWidthS(j) = 30
+                    CellWidthS(j) = Math.Max(CellWidthS(j), 30)
                 End Try
             Next
             CellWidthS(j) = Math.Max(CellWidthS(j), 35)
         Next
 
         If ShowTitle Then 'title
+            f.Dispose()
             f = New Font("Times New Roman", 12, FontStyle.Underline)
             TitleS = Title
             g.DrawString(TitleS, f, MyBrush, CSng(CellBegsaveX), CSng(CellBeg))
             CellBeg = CellBeg + 25
         End If
+        f.Dispose()
         f = New Font("Times New Roman", FontSize, FontStyle.Regular)
         CellBeginCol = CellBegsaveX
         nc = CInt(CellBegsaveX)
@@ -399,6 +401,10 @@ Partial Module MODgraphs
         Next
         ' Grid height (nRows + 1) * 20, e.g. 100 for rows 0 to 4. The 25 px title band and MyYo
         ' are not included.
+        f.Dispose()
+        TablePen.Dispose()
+        MyBrush.Dispose()
+        g.Dispose()
         Return CInt(CellHeigth + 20 * nRows) 'return diff
     End Function
 
@@ -433,7 +439,7 @@ Partial Module MODgraphs
                     ' give 100 px.
                     CellWidthS(j) = CInt(Math.Max(CellWidthS(j), TableS(j, i).Length * (FontSize - FontSize / 4) + 10))
                 Catch ex As Exception
-                    CellWidthS(j) = 30
+                    CellWidthS(j) = Math.Max(CellWidthS(j), 30)
                 End Try
             Next
             CellWidthS(j) = Math.Max(CellWidthS(j), 35)
@@ -557,7 +563,7 @@ Partial Module MODgraphs
                 Dim HeigthFillCol As Integer = RectHeight * (nRows + 1)
                 g.FillRectangle(MyBrush2, nc, y1, MyWidth, HeigthFillCol)
             Else
-                Dim HeigthFillCol As Integer = RectHeight * (ROW2 - Math.Max(ROW1, HEADERrow + 1) + (HEADERrow + 1))
+                Dim HeigthFillCol As Integer = RectHeight * (Math.Max(ROW2, HEADERrow) + 1)
                 g.FillRectangle(MyBrush2, nc, y1, MyWidth, HeigthFillCol)
             End If
         End If
