@@ -94,7 +94,7 @@ Partial Module MODgraphs
                 ' The background is filled before any cell, so borders and text paint over it.
                 g.FillRectangle(FillSolidBrush, X, Ytop, TotalTableWidth, textHeight)
             Else
-                textHeight = (ROW2 - Max(ROW1, HEADERrow + 1) + (HEADERrow + 1)) * H
+                textHeight = (Max(ROW2, HEADERrow) + 1) * H
                 g.FillRectangle(FillSolidBrush, X, Ytop, TotalTableWidth, textHeight)
 
             End If
@@ -140,6 +140,7 @@ Partial Module MODgraphs
 
         ' YY and H here come from the last column, so this is the bottom of the last row drawn in
         ' it.
+        MyFontCellsBold.Dispose() : DRWpen.Dispose() : Tsolid.Dispose() : FillSolidBrush.Dispose()
         Return YY + H
 
     End Function
@@ -216,7 +217,7 @@ Partial Module MODgraphs
             If PrintALL Then
                 textHeight = H * (NumberColumn + 1)
             Else
-                textHeight = CInt((ROW2 - Max(ROW1, HEADERrow + 1) + (HEADERrow + 1)) * H)
+                textHeight = CInt((Max(ROW2, HEADERrow) + 1) * H)
             End If
 
         End If
@@ -275,6 +276,7 @@ Partial Module MODgraphs
 
         Next
 
+        MyFontCellsBold.Dispose() : DRWpen.Dispose() : Tsolid.Dispose()
         Return YY + H
 
     End Function
