@@ -244,7 +244,7 @@ Partial Module MODgraphs
                                         ByRef UnitS As String, ByRef Type As Integer, ByRef MyFillBrush As Brush,
                                         ByRef TurnValuesToPositive As Boolean, ByRef MyGS As GraphSetting, ByRef iRound As Integer, ByRef MyFont As Font)
         Dim i, j, n As Integer
-        Dim MyPen As New Pen(Color.Black)
+        Dim MyPen As Pen
         MyPen = MyDS.MyPen
         Dim x2, x1, y2, y1, z0, y0 As Integer
         Dim MyBrush As New SolidBrush(Color.Black)
@@ -353,6 +353,7 @@ Partial Module MODgraphs
                     ' segments added here also end up in gp.
                     Case 1
                         'Fill series, must construct so filling doesnt go wild.
+                        gpplot.Dispose()
                         gpplot = gp
                         ' Closes from the last point to the zero line at the last depth, then up
                         ' the zero line to the first depth. CloseFigure returns to the first curve
@@ -415,16 +416,16 @@ Partial Module MODgraphs
                     ' Aims for about one arrow per 30 pixels. For example, Len = 300 gives 10
                     ' arrows, and with n = 50 the step is 5. When arrows would outnumber points,
                     ' the step is held at 1.
-                    Len = Abs((Yval(0) - Yval(n)) * Sclx)
+                    Len = Abs((Yval(0) - Yval(n)) * Scly)
                     j = CInt(Len / 30)
-                    j = CInt(n / j)
+                    j = CInt(n / Max(j, 1))
                     If j < 1 Then j = 1
 
                     ' Inward arrows run from the curve to the zero line, walking up from the
                     ' deepest point. Outward arrows run from the zero line to the curve.
                     If MyDS.ArrowsPointOut = False Then
                         For i = n To 0 Step -j
-                            If Abs(VAL(i, MyN) * SCLDraw) > 12 Then
+                            If Abs(VAL(i, MyN) / DIV * SCLDraw) > 12 Then
 
                                 y1 = Yo + (MyG.Ymax - Yval(i)) * Scly
                                 x1 = CInt(z0 + VAL(i, MyN) / DIV * SCLDraw)
@@ -437,7 +438,7 @@ Partial Module MODgraphs
 
                     Else
                         For i = 0 To n Step j
-                            If Abs(VAL(i, MyN) * SCLDraw) > 12 Then
+                            If Abs(VAL(i, MyN) / DIV * SCLDraw) > 12 Then
 
                                 y1 = Yo + (MyG.Ymax - Yval(i)) * Scly
                                 x1 = CInt(z0 + VAL(i, MyN) / DIV * SCLDraw)
@@ -503,7 +504,7 @@ Partial Module MODgraphs
                             x1 = CInt(z0 + VAL(i, MyN) / DIV * SCLDraw)
 
                             ' Zeros, and rows already labelled as min or max, are skipped.
-                            If VAL(i, MyN) = 0 Or i = Imax Or i = Imin Then
+                            If VAL(i, MyN) = 0 Or (i = Imax And VAL(i, MyN) > 0) Or (i = Imin And VAL(i, MyN) < 0) Then
                             Else
                                 ss = CStr(Math.Round(VAL(i, MyN) / DIV, iRound)) & " " & Unit
                                 If TurnValuesToPositive = True Then ss = CStr(Math.Abs(Math.Round(VAL(i, MyN) / DIV, iRound))) & " " & Unit
@@ -517,7 +518,7 @@ Partial Module MODgraphs
                             y1 = Yo + (MyG.Ymax - Yval(j)) * Scly
                             x1 = CInt(z0 + VAL(j, MyN) / DIV * SCLDraw + 3)
 
-                            If VAL(j, MyN) = 0 Or j = Imax Or j = Imin Then
+                            If VAL(j, MyN) = 0 Or (j = Imax And VAL(j, MyN) > 0) Or (j = Imin And VAL(j, MyN) < 0) Then
                             Else
                                 ss = CStr(Math.Round(VAL(j, MyN) / DIV, iRound)) & " " & Unit
                                 If TurnValuesToPositive = True Then ss = CStr(Math.Abs(Math.Round(VAL(j, MyN) / DIV, iRound))) & " " & Unit
@@ -535,6 +536,13 @@ Partial Module MODgraphs
             End Try
 
         End If
+
+        myPenForeColor.Dispose()
+        MyBrush.Dispose()
+        MyBrushX.Dispose()
+        gp.Dispose()
+        gp2.Dispose()
+        gpplot.Dispose()
 
     End Sub
 
