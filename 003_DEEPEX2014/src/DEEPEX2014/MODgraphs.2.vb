@@ -20,7 +20,7 @@ Namespace DEEPEX2014
             Dim X As Double
             Dim Y As Double
             Dim txt As String
-            Dim brush1 As New SolidBrush(System.Drawing.Color.Black)
+            Dim brush1 As Brush = Brushes.Black
             Dim logXaxis As Double
             Dim n As Integer
             n = nData1
@@ -171,9 +171,9 @@ Namespace DEEPEX2014
             End Try
         End Sub
         ''' <summary>
-        ''' Same as the overload above, plus iStart and transparency. Segments still start from
-        ''' PT(0), so with iStart &gt; 1 the first segment jumps straight from PT(0) to PT(iStart).
-        ''' Labels and the first mark still cover every point from 0 to n, whatever iStart is.
+        ''' Same as the overload above, plus iStart and transparency. Segments start from
+        ''' PT(iStart - 1), so with iStart &gt; 1 the points before it are not joined, and the
+        ''' first mark is at PT(iStart - 1). Labels still cover every point from 0 to n.
         ''' </summary>
         Public Sub DrawDataSeries(ByRef g As Graphics, Xo As Double, Yo As Double, ByRef MyD As DataSeriesSettings, ByRef MyG As GraphSetting, ByRef PT() As Dpoint, nData1 As Integer, ByRef MyFont As Font, ByRef iStart As Integer, ByRef UseTransparentB As Boolean, ByRef Transparent1 As Integer)
             Dim Xt As Integer, Yt As Integer
@@ -186,7 +186,7 @@ Namespace DEEPEX2014
             Dim X As Double
             Dim Y As Double
             Dim txt As String
-            Dim brush1 As New SolidBrush(System.Drawing.Color.Black)
+            Dim brush1 As Brush = Brushes.Black
             Dim logXaxis As Double
             Dim n As Integer
             n = nData1
@@ -214,10 +214,10 @@ Namespace DEEPEX2014
                     ' throws and the Catch skips the whole series.
                     MyPen.Color = Color.FromArgb(Transparent1, MyPen.Color.R, MyPen.Color.G, MyPen.Color.B)
                 End If
-                Xt0 = Xo + (PT(0).X - X) * X1 * scaleX
-                If MyG.LogScaleX Then Xt0 = Xo + (Math.Log(PT(0).X, 10) - logXaxis) * X1 * scaleX
+                Xt0 = Xo + (PT(Math.Max(iStart - 1, 0)).X - X) * X1 * scaleX
+                If MyG.LogScaleX Then Xt0 = Xo + (Math.Log(PT(Math.Max(iStart - 1, 0)).X, 10) - logXaxis) * X1 * scaleX
 
-                Yt0 = Yo + (PT(0).Y - Y) * Y1 * scaleY
+                Yt0 = Yo + (PT(Math.Max(iStart - 1, 0)).Y - Y) * Y1 * scaleY
                 If MyG.LogScaleX = False Then
                     If MyD.MarkStyle = 0 Then
                         ' With iStart = 1 this matches the first overload.
@@ -325,7 +325,7 @@ Namespace DEEPEX2014
         ''' <summary>
         ''' Draws the X axis, its ticks, grid and labels, but only when ReverseX is False. It then
         ''' draws the Y axis and right border for either ReverseY setting. xtEnd, the right end of
-        ''' the Y grid lines, is only set inside the X-axis branch.
+        ''' the Y grid lines, is set for either ReverseX setting.
         ''' </summary>
         Public Sub DrawGraphAxes(ByRef g As Graphics, Xo As Double, Yo As Integer, ByRef MyG As GraphSetting, ByRef MyFontTitle As Font, ByRef MyFont As Font)
             Dim i As Integer, ii As Integer
@@ -336,13 +336,14 @@ Namespace DEEPEX2014
             Dim xaxispen As Pen, yaxispen As Pen
             Dim major_gridpenY As Pen, minor_gridpenY As Pen
             Dim scaleX As Double = MyG.ScaleX, scaleY As Double = MyG.ScaleY
-            Dim brush1 As New SolidBrush(System.Drawing.Color.Black)
+            Dim brush1 As Brush = Brushes.Black
             Dim txt As String, s1 As Double, s2 As Double, linesize As Integer
 
             Dim major_gridpenX As Pen, minor_gridpenX As Pen
             xaxispen = MyG.XaxisPen
             major_gridpenX = MyG.MajorGridPenX
             minor_gridpenX = MyG.MinorGridPenX
+            xtEnd = Xo + Math.Abs(MyG.Xmax - MyG.Xmin) * scaleX
             If MyG.ReverseX = False Then
                 xt = Xo
                 yt = Yo
