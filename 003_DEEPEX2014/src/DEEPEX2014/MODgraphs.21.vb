@@ -173,6 +173,7 @@ Partial Module MODgraphs
         Dim Yodd As Integer
         Dim YSmalltick As Integer
         MyBrush = New SolidBrush(Color.Black)
+        Try
 
         'X-AXIS
 
@@ -397,10 +398,10 @@ Partial Module MODgraphs
                 If MyG.UseMinorTickX = True And Tx2 > MyG.Xmin Then
                     Dim tt As Double = t - 1
                     Dim tint As Double = System.Math.Pow(10, tt)
-                    Dim TXMin As Double = Tx2
-                    For sX = Tx2 + TXMin To tint - TXMin Step TXMin
-                        X2 = CInt(Xo + (Math.Log10(sX) - Math.Log10(MyG.Xmin)) * deltapixelsperunitXe)
-                        If sX <= MyG.Xmax Then g.DrawLine(Bpen, X2, Y1, X2, YSmalltick)
+                    Dim TXMin As Double = tint
+                    For sX = tint + TXMin To Tx2 - TXMin Step TXMin
+                        X2 = CInt(Xo + (Math.Log10(MyG.Xmax) - Math.Log10(sX)) * deltapixelsperunitXe)
+                        If sX >= MyG.Xmin Then g.DrawLine(Bpen, X2, Y1, X2, YSmalltick)
                     Next
                 End If
 
@@ -409,7 +410,7 @@ Partial Module MODgraphs
                     Dim tint As Double = System.Math.Pow(10, tt)    'go to higher power
                     Dim TXstep As Double = Tx2     'draw line at the max power Tx2 
                     For sX = Tx2 + TXstep To tint - TXstep Step TXstep 'draw minor gridlines
-                        X2 = CInt(Xo + (Math.Log10(sX) - Math.Log10(MyG.Xmin)) * deltapixelsperunitXe)    'change to log
+                        X2 = CInt(Xo + (Math.Log10(MyG.Xmax) - Math.Log10(sX)) * deltapixelsperunitXe)    'change to log
                         If sX <= MyG.Xmax Then g.DrawLine(BpenMi, X2, Y1, X2, YM)
                     Next
 
@@ -460,7 +461,7 @@ Partial Module MODgraphs
             g.DrawLine(Bpen, X1, Y1, X2, Y2) 'draws the y-axis
 
             'draws the grid lines if applicable-----------------------------------------------------------------------
-            Yodd = CInt(Xo + (MyG.Xmax - MyG.Xmin) * deltapixelsperunitXe) 'this is the ending point for the Y grid lines
+            Yodd = CInt(Xo + System.Math.Abs(Math.Log10(MyG.Xmax) - Math.Log10(MyG.Xmin)) * deltapixelsperunitXe) 'this is the ending point for the Y grid lines
             If MyG.UseMajorGridY = True Then g.DrawLine(Bpen, Yodd, Y1, Yodd, Y2)
 
             'outside the mode gets a little tricker using rotate string
@@ -527,7 +528,7 @@ Partial Module MODgraphs
             g.DrawLine(Bpen, X1, Y1, X2, Y2) 'draws the y-axis
 
             'draws the grid lines if applicable-----------------------------------------------------------------------
-            Yodd = CInt(Xo + (MyG.Xmax - MyG.Xmin) * deltapixelsperunitXe) 'this is the ending point for the Y grid lines
+            Yodd = CInt(Xo + System.Math.Abs(Math.Log10(MyG.Xmax) - Math.Log10(MyG.Xmin)) * deltapixelsperunitXe) 'this is the ending point for the Y grid lines
             If MyG.UseMajorGridY = True Then g.DrawLine(Bpen, Yodd, Y1, Yodd, Y2)
 
             'outside the mode gets a little tricker using rotate string
@@ -582,6 +583,9 @@ Partial Module MODgraphs
 
             Next
         End If
+        Finally
+            MyBrush.Dispose()
+        End Try
     End Sub
     ''' <summary>
     ''' Draws a framed, centred label spanning data values x1 to x2 at pixel row y with height H,
@@ -626,6 +630,7 @@ Partial Module MODgraphs
         MyStringFormat.LineAlignment = StringAlignment.Center
 
         g.DrawString(temps, MyFont, MyB, MyRectangleF, MyStringFormat)
+        MyStringFormat.Dispose()
         Dim myrect As New Rectangle()
         myrect.X = MyX1
         myrect.Y = y
