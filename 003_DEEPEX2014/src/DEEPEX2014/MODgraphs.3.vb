@@ -52,13 +52,14 @@ Partial Module MODgraphs
             Else
                 g.DrawString(MyG.Xtitle, MyFont, MyBrush, (i + j) / 2 - MyG.Xtitle.Length * 3, k - 40)
             End If
+            MyFont.Dispose()
             MyFont = New Font("Tahoma", 10, FontStyle.Regular)
             Xaxis = MyG.Xmin
             r = Xo
             ' Ticks point into the plot: downward when ReverseY, otherwise upward.
             If MyG.ReverseY = True Then
                 l = Yo + MyG.TickSizeX
-                n = Yo + MyG.TickSizeX / 2
+                n = Yo + MyG.TickSizeXmin
             Else
                 l = Yo - MyG.TickSizeX
                 n = Yo - MyG.TickSizeXmin
@@ -114,6 +115,7 @@ Partial Module MODgraphs
             m = Xo + (MyG.Xmax - MyG.Xmin) * MyXscale
             ' The right border is drawn with the axis pen, and only when major Y gridlines are on.
             If MyG.UseMajorGridY Then g.DrawLine(MyPen, m, k, m, l)
+            MyFont.Dispose()
             MyFont = New Font("Tahoma", 12, FontStyle.Bold)
             ' Text from "(" onward moves to a second line, so "Depth (m)" becomes "Depth " over
             ' "(m)". A "(" at index 0, or none at all, keeps one line.
@@ -128,6 +130,7 @@ Partial Module MODgraphs
             g.DrawString(mytitle, MyFont, MyBrush, i - 55, (k + l) / 2)
             Yaxis = MyG.Ymax
             s = Yo
+            MyFont.Dispose()
             MyFont = New Font("Arial", 10, FontStyle.Regular)
             j = Xo + MyG.TickSizeY
             m = Xo + MyG.TickSizeYmin
@@ -149,7 +152,9 @@ Partial Module MODgraphs
                     If Yaxis > MyG.Ymin Then
                         For Yaxis1 = Yaxis - MyG.MinorGridY To Yaxis - MyG.MajorGridY + MyG.MinorGridY Step -MyG.MinorGridY
                             n = k + (MyG.Ymax - Yaxis1) * MyYscale
-                            g.DrawLine(MyPen, i, n, m, n)
+                            If Yaxis1 >= MyG.Ymin Then
+                                g.DrawLine(MyPen, i, n, m, n)
+                            End If
                         Next
                     End If
                 End If
@@ -157,7 +162,9 @@ Partial Module MODgraphs
                     If Yaxis > MyG.Ymin Then
                         For Yaxis1 = Yaxis - MyG.MinorGridY To Yaxis - MyG.MajorGridY + MyG.MinorGridY Step -MyG.MinorGridY
                             n = k + (MyG.Ymax - Yaxis1) * MyYscale
-                            g.DrawLine(MyGridPenY1, i, n, p, n)
+                            If Yaxis1 >= MyG.Ymin Then
+                                g.DrawLine(MyGridPenY1, i, n, p, n)
+                            End If
                         Next
                     End If
                 End If
@@ -172,6 +179,7 @@ Partial Module MODgraphs
             m = Xo + (MyG.Xmax - MyG.Xmin) * MyXscale
             If MyG.UseMajorGridY Then g.DrawLine(MyPen, m, k, m, l)
 
+            MyFont.Dispose()
             MyFont = New Font("Tahoma", 12, FontStyle.Bold)
             iCount = MyG.Ytitle.IndexOf("(")
             If iCount > 0 Then
@@ -184,6 +192,7 @@ Partial Module MODgraphs
             g.DrawString(mytitle, MyFont, MyBrush, i - 55, (k + l) / 2)
             Yaxis = MyG.Ymax
             s = Yo
+            MyFont.Dispose()
             MyFont = New Font("Tahoma", 10, FontStyle.Regular)
             j = Xo + MyG.TickSizeY
             m = Xo + MyG.TickSizeYmin
@@ -203,7 +212,9 @@ Partial Module MODgraphs
                     If Yaxis > MyG.Ymin Then
                         For Yaxis1 = Yaxis - MyG.MinorGridY To Yaxis - MyG.MajorGridY + MyG.MinorGridY Step -MyG.MinorGridY
                             n = k + (Yaxis1 - MyG.Ymin) * MyYscale
-                            g.DrawLine(MyPen, i, n, m, n)
+                            If Yaxis1 >= MyG.Ymin Then
+                                g.DrawLine(MyPen, i, n, m, n)
+                            End If
                         Next
                     End If
                 End If
@@ -211,12 +222,17 @@ Partial Module MODgraphs
                     If Yaxis > MyG.Ymin Then
                         For Yaxis1 = Yaxis - MyG.MinorGridY To Yaxis - MyG.MajorGridY + MyG.MinorGridY Step -MyG.MinorGridY
                             n = k + (Yaxis1 - MyG.Ymin) * MyYscale
-                            g.DrawLine(MyGridPenY1, i, n, p, n)
+                            If Yaxis1 >= MyG.Ymin Then
+                                g.DrawLine(MyGridPenY1, i, n, p, n)
+                            End If
                         Next
                     End If
                 End If
             Next
         End If
+        MyFont.Dispose()
+        MyBrush.Dispose()
+        g.Dispose()
     End Sub
 
     Public Function DrawAxes_Xlog(ByRef g As Graphics, ByRef SCLx As Double, ByRef SCLy As Double, ByRef Xo As Integer, ByRef Yo As Integer, ByRef MyG As GraphSetting, ByRef MyWidth As Integer, ByRef MyHeight As Integer, ByRef XSP As Integer, ByRef YSP As Integer) As Double
@@ -228,10 +244,12 @@ Partial Module MODgraphs
         Dim A1 As Double = 1
         Xaxis = MyG.Xmin
         PenIn = MyG.MinorGridPenX
+        MyPen.Dispose()
         MyPen = MyG.MajorGridPenX
         pwr = 1
-        ' A log axis cannot start at 0, so the decade search starts from 1 instead.
-        If MyG.Xmin = 0 Then
+        ' A log axis cannot start at 0, and the walk below starts from 1 when Xmin is below 10,
+        ' so the decade search starts from 1 in that case too.
+        If MyG.Xmin < 10 Then
             Xaxis1 = 1
         Else
             Xaxis1 = MyG.Xmin
@@ -281,6 +299,7 @@ Partial Module MODgraphs
                 ' Leaves both loops at once. Xaxis then holds the first 1..10 multiple beyond
                 ' Xmax, which the caller and the right border rely on.
                 If Xaxis > MyG.Xmax Then GoTo EndXaxis
+                If Xaxis < MyG.Xmin Then Continue For
                 Xaxis_ = Xo + (Math.Log(Xaxis, 10) - Xmn) * SCLx
                 ' Any exception from one line or label is ignored and the walk continues.
                 Try
@@ -333,6 +352,7 @@ EndXaxis:
             maxY = Xo + (Math.Log(MyG.Xmax, 10) - Xmn) * SCLx
             cnt = maxY
             If MyG.UseMajorGridY Then g.DrawLine(MyPen, maxY, Yt, maxY, Yscl)
+            TekenFont.Dispose()
             TekenFont = New Font("Arial", 12, FontStyle.Bold)
             mCount = MyG.Ytitle.IndexOf("(")
             If mCount > 0 Then
@@ -345,6 +365,7 @@ EndXaxis:
             g.DrawString(myTitle, TekenFont, TekenBrush, Xt - 55, (Yt + Yscl) / 2)
             Yaxis = MyG.Ymax
             totX = Yo
+            TekenFont.Dispose()
             TekenFont = New Font("Arial", 10, FontStyle.Regular)
             Xscl = Xo + MyG.TickSizeY
             Y_ = Xo + MyG.TickSizeYmin
@@ -375,6 +396,7 @@ EndXaxis:
                     End If
                 End If
             Next
+            TekenFont.Dispose()
             TekenFont = New Font("Arial", 12, FontStyle.Bold)
             ' With ReverseY the X title goes 40 px below the bottom of the plot.
             Yt = Yo + (MyG.Ymax - MyG.Ymin) * SCLy + 40
@@ -389,6 +411,7 @@ EndXaxis:
             maxY = Xo + (Math.Log(MyG.Xmax, 10) - Xmn) * SCLx
             cnt = maxY
             If MyG.UseMajorGridY Then g.DrawLine(MyPen, maxY, Yt, maxY, Yscl)
+            TekenFont.Dispose()
             TekenFont = New Font("Arial", 12, FontStyle.Bold)
             mCount = MyG.Ytitle.IndexOf("(")
             If mCount > 0 Then
@@ -401,6 +424,7 @@ EndXaxis:
             g.DrawString(myTitle, TekenFont, TekenBrush, Xt - 55, (Yt + Yscl) / 2)
             Yaxis = MyG.Ymax
             totX = Yo
+            TekenFont.Dispose()
             TekenFont = New Font("Arial", 10, FontStyle.Regular)
             Xscl = Xo + MyG.TickSizeY
             Y_ = Xo + MyG.TickSizeYmin
@@ -431,10 +455,13 @@ EndXaxis:
                     End If
                 End If
             Next
+            TekenFont.Dispose()
             TekenFont = New Font("Arial", 12, FontStyle.Bold)
             Yt = Yo - 40
             g.DrawString(MyG.Xtitle, TekenFont, TekenBrush, (Xt + cnt) / 2 - (MyG.Xtitle.Length * 3), Yt)
         End If
+        TekenFont.Dispose()
+        TekenBrush.Dispose()
         Return Xaxis
     End Function
 
