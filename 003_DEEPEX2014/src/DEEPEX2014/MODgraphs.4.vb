@@ -77,6 +77,7 @@ Partial Module MODgraphs
                 ' so the maximum sits at Xo or Yo. With Xmax = 10 and sx = 50, Xval = 4 gives xi =
                 ' Xo + 300.
                 If MyG.ReverseY = False Then p = 1 : YMA = MyG.Ymin Else p = -1 : YMA = MyG.Ymax
+                MyPen.Dispose()
                 MyPen = MyD1.MyPen
 
 
@@ -89,7 +90,7 @@ Partial Module MODgraphs
                 End If
 
                 If MyD1.MarkStyle > 0 Then
-                    DrawMark(target, xi, yi, MyD1)
+                    DrawMark(g, xi, yi, MyD1)
                 End If
 
                 If MyD1.ShowXvalues = True And MyD1.ShowYvalues = True Then
@@ -126,7 +127,8 @@ Partial Module MODgraphs
                 End If
 
             Catch ex As Exception
-
+                System.Diagnostics.Debug.WriteLine(ex.ToString)
+                k = 0
             End Try
 
 
@@ -190,6 +192,11 @@ Partial Module MODgraphs
             End Select
 
         End If
+
+        If MyPen IsNot MyD1.MyPen Then MyPen.Dispose()
+        MyBrush.Dispose()
+        Fonter.Dispose()
+        g.Dispose()
 
     End Sub
 
@@ -581,6 +588,7 @@ Partial Module MODgraphs
         ' LPX held the frame height until here and is now reused as the x where each sample line
         ' ends (MyX0 + 25), so the frame must be filled and outlined before this line.
         LPX = MyX0 + 25
+        MyPen.Dispose()
 
         For h = 0 To Total_Series
 
@@ -601,6 +609,9 @@ Partial Module MODgraphs
 
 
         Next
+        fonte1.Dispose()
+        brush1.Dispose()
+        brush2.Dispose()
     End Sub
 
     ''' <summary>
