@@ -30,7 +30,7 @@ Partial Module MODgraphs
 		Dim XsmallG As Double
 		
 		
-		Dim brBlack As SolidBrush = New SolidBrush(Color.Black)
+		Dim brBlack As SolidBrush = CType(Brushes.Black, SolidBrush)
 		
 		Dim XaxisPen As Pen
 		Dim MajorGridPenX As Pen
@@ -129,7 +129,7 @@ Partial Module MODgraphs
 				If ii >= 3 Then Exit Do
 			Loop
 			'non esiste neppure se Xmin=0 e Xmax = Majorgrid modifica anche Xmax
-			MyG.Xmax = (Math.Abs((MyG.Xmax - MyG.Xmin) / MyG.MajorGridX) - Int((MyG.Xmax - MyG.Xmin) / MyG.MajorGridX)) * MyG.MajorGridX + MyG.Xmax
+			MyG.Xmax = MyG.Xmin + Math.Ceiling(Math.Abs((MyG.Xmax - MyG.Xmin) / MyG.MajorGridX) - 0.000001) * MyG.MajorGridX
 			
 			'ridimensiono in modo da visualizzare 2 o 4 Major Grid ma in un intervallo + ampio
 			If ii > 0 Then
@@ -208,7 +208,7 @@ Partial Module MODgraphs
 		Dim XsmallG As Double
 		
 		
-		Dim brBlack As SolidBrush = New SolidBrush(Color.Black)
+		Dim brBlack As SolidBrush = CType(Brushes.Black, SolidBrush)
 		
 		Dim XaxisPen As Pen
 		Dim MajorGridPenX As Pen
@@ -403,7 +403,7 @@ Partial Module MODgraphs
 		Dim Ybig As Double
 		
 		
-		Dim brBlack As SolidBrush = New SolidBrush(Color.Black)
+		Dim brBlack As SolidBrush = CType(Brushes.Black, SolidBrush)
 		
 		Dim XaxisPen As Pen
 		Dim MajorGridPen As Pen
@@ -485,7 +485,7 @@ Partial Module MODgraphs
 				If MyG.CustomLocateZeroX = True Then
 					MyG.CustomLocation.X = CInt(Xo + Math.Abs(MyG.Xmin) * MyG.ScaleX)
 				End If
-				dx = MyG.ScaleX
+				dy = MyG.ScaleY
 			End If
 			
 			For Ybig = MyG.Ymin To MyG.Ymax Step MyG.MajorGridY
@@ -540,6 +540,7 @@ Partial Module MODgraphs
 				
 				Dim MyS As SizeF = g.MeasureString(MyG.Ytitle,MyFontTitle)
 				DrawRotatedText(g,MyG.Ytitle,270,CInt(Xo - MyS.Height),CInt(0.5 * (iYEnd + iYStart) + MyS.Width / 2),NewFont,brBlack)
+				NewFont.Dispose()
 				
 			Catch ex As Exception
 				
@@ -584,14 +585,14 @@ Partial Module MODgraphs
 				If MyG.CustomLocateZeroX = True Then
 					MyG.CustomLocation.X = CInt(Xo + Math.Abs(MyG.Xmin) * MyG.ScaleX)
 				End If
-				dx = MyG.ScaleX
+				dy = MyG.ScaleY
 			End If
 			
 			For Ybig = MyG.Ymin To MyG.Ymax Step MyG.MajorGridY
 				
 				' Not reversed: Ymin is at Yo and values grow downward.
 				r = CInt(Yo + (Ybig - MyG.Ymin) * dy)
-				If MyG.UseMajorTickX = True Then
+				If MyG.UseMajorTickY = True Then
 					' draws major tick along the y-axis
 					g.DrawLine(XaxisPen,iXStart,r,iXEnd,r)
 				End If
@@ -645,7 +646,7 @@ Partial Module MODgraphs
 		Dim XsmallG As Double
 		
 		
-		Dim brBlack As SolidBrush = New SolidBrush(Color.Black)
+		Dim brBlack As SolidBrush = CType(Brushes.Black, SolidBrush)
 		
 		Dim XaxisPen As Pen
 		Dim MajorGridPenX As Pen
@@ -824,6 +825,7 @@ Partial Module MODgraphs
 				g.DrawString(VAL,MyF,MyBR,CSng(BX + 3),CSng(BY - 12))
 			End If
 		End If
+		MyPen.Dispose()
 	End Sub
 	
 
