@@ -56,10 +56,12 @@ Partial Module MODgraphs
             Y1 = Yo + (Yval(0) - Ymin) * sY * SCLy
 
             'find max and min x ***
+            ixUp = -1
+            ixDw = -1
 
             For i = 0 To nData
                 ' vUp and vDw start at 0, so ixUp is set only if some X is above zero, and ixDw
-                ' only if some X is below zero. Otherwise they stay 0, and the vUp=0 and vDw=0
+                ' only if some X is below zero. Otherwise they stay -1, and the vUp=0 and vDw=0
                 ' tests below suppress those labels. The strict comparisons keep the first index
                 ' on ties.
                 If (Xval(i) > vUp) Then
@@ -73,9 +75,9 @@ Partial Module MODgraphs
                 End If
             Next i
 
-            ' Tests the pairs (i, i+1) up to i+1 = nData-1. The last point gets its own label
+            ' Tests the pairs (i, i+1) up to i+1 = nData. The last point gets its own label
             ' after the loop.
-            For i = 0 To nData - 2
+            For i = 0 To nData - 1
                 ' When i is the max or min index the step test is skipped, and that point is
                 ' labelled once by the blocks below instead.
                 If (Not (i = ixUp) And Not (i = ixDw)) Then
@@ -224,6 +226,8 @@ Partial Module MODgraphs
         MyPen.Width = 2.0!
         g.FillRectangle(MyFontWhite, X1, Y1, maxWidth, maxHeight)
         g.DrawRectangle(MyPen, X1, Y1, maxWidth, maxHeight)
+        MyPen.Dispose()
+        MyFontWhite.Dispose()
 
         XSR = X1 + DY
         YSR = Y1 + DY
@@ -252,6 +256,7 @@ Partial Module MODgraphs
                 YSR = YSR + myHeight
             End If
         Next
+        MyFontBlack.Dispose()
 
     End Sub
 
@@ -452,11 +457,13 @@ Partial Module MODgraphs
             tmpPoint2.Y = newY2
 
             Dim MyBrush As New SolidBrush(MyColor)
-            g.DrawString(MyText, MyFont, MyBrush, New RectangleF(newX1, newY1, newX2, newY2))
+            g.DrawString(MyText, MyFont, MyBrush, New PointF(newX1, newY1))
+            MyBrush.Dispose()
             MyPen.Width = 1
         Catch
 
         End Try
+        MyPen.Dispose()
 
     End Sub
 
@@ -603,6 +610,7 @@ Partial Module MODgraphs
             ' Both gradient colours are the pen colour, so the text comes out in one solid colour.
             Dim MyBrush As New System.Drawing.Drawing2D.LinearGradientBrush(TutP1, TutP2, MyPen.Color, MyPen.Color)
             g.DrawString(MyText, MyFont, MyBrush, New RectangleF(newX1, newY1, newX2, newY2))
+            MyBrush.Dispose()
 
         Catch
 
@@ -741,6 +749,7 @@ Partial Module MODgraphs
             TutP2.Y = newY2
             Dim MyBrush As New System.Drawing.Drawing2D.LinearGradientBrush(TutP1, TutP2, MyPen.Color, MyPen.Color)
             g.DrawString(MyText, MyFont, MyBrush, New RectangleF(newX1, newY1, newX2, newY2))
+            MyBrush.Dispose()
 
         Catch
 
