@@ -235,14 +235,14 @@ Partial Module MODgraphs
                 Y6 = Y5 + y4 * 2
 
 
-            ElseIf THETA3 >= 3.665191429188092 And THETA3 < 3.6651914291880923 Then
+            ElseIf THETA3 >= 3.665191429188092 And THETA3 < 4.1887902047863905 Then
                 X5 = x3 - x4
                 Y5 = y3 - y4
                 X6 = X5 + x4
                 Y6 = Y5 + y4 * 2
 
 
-            ElseIf THETA3 >= 3.6651914291880923 And THETA3 <= 5.759586531581287 Then
+            ElseIf THETA3 >= 4.1887902047863905 And THETA3 < 5.235987755982989 Then
                 ' Here sin is negative, so the anchor lies above the centre on screen. Lifting the
                 ' box by y4 keeps the text off the arc.
                 X5 = x3 - x4 / 2
@@ -257,7 +257,7 @@ Partial Module MODgraphs
                 X6 = X5 + x4
                 Y6 = Y5 + y4 * 2
 
-            ElseIf THETA3 > 5.759586531581287 And THETA3 <= 6.283185307179586 Then
+            ElseIf THETA3 >= 5.759586531581287 And THETA3 <= 6.283185307179586 Then
                 X5 = x3
                 Y5 = y3 - y4 / 2
                 X6 = X5 + x4
@@ -274,9 +274,12 @@ Partial Module MODgraphs
             ' Y5, so the two points never coincide, even for empty text.
             Dim mybrush As System.Drawing.Drawing2D.LinearGradientBrush = New System.Drawing.Drawing2D.LinearGradientBrush(bsbpp, bsbpS, MyColor, MyColor)
 
-            g.DrawString(MyText, MyFont1, mybrush, New System.Drawing.RectangleF(X5, Y5, X6, Y6))
+            g.DrawString(MyText, MyFont1, mybrush, New System.Drawing.PointF(X5, Y5))
             myPen.Width = 1
             myPen.Color = Color.Black
+            mybrush.Dispose()
+            MyFont1.Dispose()
+            myPen.Dispose()
         Catch terr As Exception
         End Try
     End Sub
@@ -471,14 +474,14 @@ Partial Module MODgraphs
                 Y6 = Y5 + y4 * 2
 
 
-            ElseIf THETA3 >= 3.665191429188092 And THETA3 < 3.6651914291880923 Then
+            ElseIf THETA3 >= 3.665191429188092 And THETA3 < 4.1887902047863905 Then
                 X5 = x3 - x4
                 Y5 = y3 - y4
                 X6 = X5 + x4
                 Y6 = Y5 + y4 * 2
 
 
-            ElseIf THETA3 >= 3.6651914291880923 And THETA3 <= 5.759586531581287 Then
+            ElseIf THETA3 >= 4.1887902047863905 And THETA3 < 5.235987755982989 Then
                 X5 = x3 - x4 / 2
                 Y5 = y3 - y4
                 X6 = X5 + x4
@@ -491,7 +494,7 @@ Partial Module MODgraphs
                 X6 = X5 + x4
                 Y6 = Y5 + y4 * 2
 
-            ElseIf THETA3 > 5.759586531581287 And THETA3 <= 6.283185307179586 Then
+            ElseIf THETA3 >= 5.759586531581287 And THETA3 <= 6.283185307179586 Then
                 X5 = x3
                 Y5 = y3 - y4 / 2
                 X6 = X5 + x4
@@ -506,9 +509,11 @@ Partial Module MODgraphs
 
             Dim mybrush As System.Drawing.Drawing2D.LinearGradientBrush = New System.Drawing.Drawing2D.LinearGradientBrush(bsbpp, bsbpS, MyColor, MyColor)
 
-            g.DrawString(MyText, MyFont, mybrush, New System.Drawing.RectangleF(X5, Y5, X6, Y6))
+            g.DrawString(MyText, MyFont, mybrush, New System.Drawing.PointF(X5, Y5))
             myPen.Width = 1
             myPen.Color = Color.Black
+            mybrush.Dispose()
+            myPen.Dispose()
         Catch terr As Exception
         End Try
     End Sub
@@ -719,14 +724,14 @@ Partial Module MODgraphs
                 Y6 = Y5 + y4 * 2
 
 
-            ElseIf THETA3 >= 3.665191429188092 And THETA3 < 3.6651914291880923 Then
+            ElseIf THETA3 >= 3.665191429188092 And THETA3 < 4.1887902047863905 Then
                 X5 = x3 - x4
                 Y5 = y3 - y4
                 X6 = X5 + x4
                 Y6 = Y5 + y4 * 2
 
 
-            ElseIf THETA3 >= 3.6651914291880923 And THETA3 <= 5.759586531581287 Then
+            ElseIf THETA3 >= 4.1887902047863905 And THETA3 < 5.235987755982989 Then
                 X5 = x3 - x4 / 2
                 Y5 = y3 - y4
                 X6 = X5 + x4
@@ -739,7 +744,7 @@ Partial Module MODgraphs
                 X6 = X5 + x4
                 Y6 = Y5 + y4 * 2
 
-            ElseIf THETA3 > 5.759586531581287 And THETA3 <= 6.283185307179586 Then
+            ElseIf THETA3 >= 5.759586531581287 And THETA3 <= 6.283185307179586 Then
                 X5 = x3
                 Y5 = y3 - y4 / 2
                 X6 = X5 + x4
@@ -754,9 +759,12 @@ Partial Module MODgraphs
 
             Dim mybrush As System.Drawing.Drawing2D.LinearGradientBrush = New System.Drawing.Drawing2D.LinearGradientBrush(bsbpp, bsbpS, MyColor, MyColor)
 
-            g.DrawString(MyText, MyFont1, mybrush, New System.Drawing.RectangleF(X5, Y5, X6, Y6))
+            g.DrawString(MyText, MyFont1, mybrush, New System.Drawing.PointF(X5, Y5))
             myPen.Width = 1
             myPen.Color = Color.Black
+            mybrush.Dispose()
+            MyFont1.Dispose()
+            myPen.Dispose()
         Catch terr As Exception
         End Try
     End Sub
