@@ -193,11 +193,13 @@ Partial Module MODgraphs
 
                 ' The angle is passed in whole degrees. Example: THETA = PI/2 gives 90.
                 RotateString(g, MyText, CInt((THETA) * 180 / PI), CInt(X), CInt(Y), MyFont)
+                MyBrush2.Dispose()
 
             Else
                 g.DrawString(MyText, MyFont, MyLinearGradientBrush, _
-                    New RectangleF(CSng(MyPoint1.X), CSng(MyPoint1.Y), CSng(MyPoint2.X), CSng(MyPoint2.Y)))
+                    MyPoint1)
             End If
+            MyLinearGradientBrush.Dispose()
 
 
             ' Pen is a reference type, so this resets the caller's pen to 1 pixel black. The reset
@@ -382,11 +384,13 @@ Partial Module MODgraphs
                 Y = (y3 + y4) / 2 - factor * (g.MeasureString(MyText, MyFont).Width / 2) * Sin(THETA) + factor * g.MeasureString(MyText, MyFont).Height * Cos(THETA)
 
                 RotateString(g, MyText, CInt((THETA) * 180 / PI), CInt(X), CInt(Y), MyFont)
+                MyBrush2.Dispose()
 
             Else
                 g.DrawString(MyText, MyFont, MyLinearGradientBrush, _
-                    New RectangleF(CSng(MyPoint1.X), CSng(MyPoint1.Y), CSng(MyPoint2.X), CSng(MyPoint2.Y)))
+                    MyPoint1)
             End If
+            MyLinearGradientBrush.Dispose()
 
             MyPen.Width = 1
             MyPen.Color = Color.Black
@@ -519,7 +523,8 @@ Partial Module MODgraphs
                 New LinearGradientBrush(MyPoint1, MyPoint2, MyPen.Color, MyPen.Color)
             'Write the text
             g.DrawString(MyText, MyFont, MyLinearGradientBrush, _
-                    New RectangleF(CSng(MyPoint1.X), CSng(MyPoint1.Y), CSng(MyPoint2.X), CSng(MyPoint2.Y)))
+                    MyPoint1)
+            MyLinearGradientBrush.Dispose()
 
         Catch
         End Try
@@ -594,11 +599,12 @@ Partial Module MODgraphs
                 X1 = CInt(X + W - STR_W - 2)
         End Select
 
+        H1 = STR_L.Height
         Select Case ALL_Y
             Case -1
                 Y1 = Y + 2
             Case 0
-                Y1 = CInt(Y + 2 + H1 / 2)
+                Y1 = CInt(Y + H / 2 - H1 / 2)
             Case 1
                 Y1 = CInt(Y + H - 2 - H1)
         End Select
@@ -668,11 +674,12 @@ Partial Module MODgraphs
                 X1 = CInt(X + W - STR_W - 2)
         End Select
 
+        H1 = STR_L.Height
         Select Case ALL_Y
             Case -1
                 Y1 = Y + 2
             Case 0
-                Y1 = CInt(Y + 2 + H1 / 2)
+                Y1 = CInt(Y + H / 2 - H1 / 2)
             Case 1
                 Y1 = CInt(Y + H - 2 - H1)
         End Select
