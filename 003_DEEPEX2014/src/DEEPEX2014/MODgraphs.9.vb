@@ -230,6 +230,7 @@ Partial Module MODgraphs
         Catch ex As Exception
 
         End Try
+        brush.Dispose()
 
 
     End Sub
@@ -270,7 +271,7 @@ Partial Module MODgraphs
             ScaleY = MyG.ScaleY
         End If
         'X axes
-        Dim h1sc As Integer
+        Dim h1sc As Integer = CInt(Xo + Math.Abs(MyG.Xmax - MyG.Xmin) * ScaleX)
         Dim v1sc As Integer
         Dim majorGridPen, minorgridpen, xaxispen As Pen
         xaxispen = MyG.XaxisPen
@@ -278,7 +279,7 @@ Partial Module MODgraphs
         minorgridpen = MyG.MinorGridPenX
         Dim fg As Double
         ' Nothing for X is drawn when ReverseX is set. h1sc, the right end of the horizontal Y
-        ' grid lines, is set only in this branch.
+        ' grid lines, is set above and again in this branch.
         If Not MyG.ReverseX Then
 
             ixaxis1 = Xo ''X coordinate of first point
@@ -307,7 +308,7 @@ Partial Module MODgraphs
             ' Ticks point into the plot: upward when Y is normal, downward when Y is reversed.
             If MyG.ReverseY Then
                 j = Yo + MyG.TickSizeX
-                spazio = CInt(Yo + MyG.TickSizeX / 2)
+                spazio = CInt(Yo + MyG.TickSizeXmin)
             Else
                 j = Yo - MyG.TickSizeX
                 spazio = Yo - MyG.TickSizeXmin
@@ -426,7 +427,7 @@ Partial Module MODgraphs
                     ' Minor Y marks fill each gap downward from yval and skip the major positions.
                     For fg = yval - MyG.MinorGridY To yval - MyG.MajorGridY + MyG.MinorGridY Step -MyG.MinorGridY
                         jyaxis1 = CInt(Yo + (MyG.Ymax - fg) * ScaleY)
-                        g.DrawLine(xaxispen, ixaxis1, jyaxis1, dxval, jyaxis1)
+                        If fg >= MyG.Ymin Then g.DrawLine(xaxispen, ixaxis1, jyaxis1, dxval, jyaxis1)
                     Next
 
                 End If
@@ -435,7 +436,7 @@ Partial Module MODgraphs
 
                     For fg = yval - MyG.MinorGridY To yval - MyG.MajorGridY + MyG.MinorGridY Step -MyG.MinorGridY
                         jyaxis1 = CInt(Yo + (MyG.Ymax - fg) * ScaleY)
-                        g.DrawLine(minorgridpen, ixaxis1, jyaxis1, h1sc, jyaxis1)
+                        If fg >= MyG.Ymin Then g.DrawLine(minorgridpen, ixaxis1, jyaxis1, h1sc, jyaxis1)
                     Next
 
                 End If
@@ -493,7 +494,7 @@ Partial Module MODgraphs
                     For fg = yval - MyG.MinorGridY To yval - MyG.MajorGridY + MyG.MinorGridY Step -MyG.MinorGridY
                         jyaxis1 = CInt(Yo + (fg - MyG.Ymin) * ScaleY)
 
-                        g.DrawLine(xaxispen, ixaxis1, jyaxis1, dxval, jyaxis1)
+                        If fg >= MyG.Ymin Then g.DrawLine(xaxispen, ixaxis1, jyaxis1, dxval, jyaxis1)
                     Next
 
                 End If
@@ -502,7 +503,7 @@ Partial Module MODgraphs
 
                     For fg = yval - MyG.MinorGridY To yval - MyG.MajorGridY + MyG.MinorGridY Step -MyG.MinorGridY
                         jyaxis1 = CInt(Yo + (fg - MyG.Ymin) * ScaleY)
-                        g.DrawLine(minorgridpen, ixaxis1, jyaxis1, h1sc, jyaxis1)
+                        If fg >= MyG.Ymin Then g.DrawLine(minorgridpen, ixaxis1, jyaxis1, h1sc, jyaxis1)
                     Next
 
                 End If
@@ -510,6 +511,7 @@ Partial Module MODgraphs
 
             'no reverse
         End If
+        brush.Dispose()
 
     End Sub
 
@@ -710,6 +712,7 @@ Partial Module MODgraphs
         Catch ex As Exception
 
         End Try
+        brush.Dispose()
     End Sub
 
 
