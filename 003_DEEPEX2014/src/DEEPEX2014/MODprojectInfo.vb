@@ -318,6 +318,7 @@ Public Module MODprojectInfo
                 MyI.ConvG = 1.0#
                 MyI.ConvC = 1.0#
                 MyI.ConvDX = 1.0#
+                MyI.ConvDC = 1.0#
                 MyI.ConvLD = 1.0#
                 MyI.ConvEA = 1.0#
                 MyI.ConvEL = 1.0#
@@ -350,8 +351,10 @@ Public Module MODprojectInfo
         linePen = New Pen(Color.Black)
         fillBrush = New SolidBrush(Color.Black)
         linePen.Width = 1.0#
+        myFont.Dispose()
         myFont = New Font("Times New Roman", 18, FontStyle.Bold)
         ev.Graphics.DrawString(MyI.Company, myFont, fillBrush, MyXin, MyYin)
+        myFont.Dispose()
         myFont = New Font("Times New Roman", 10, FontStyle.Bold)
         ' Page, date and file number sit at a fixed x of 600, not offset by MyXo.
         ev.Graphics.DrawString("Page: " & MyPGN, myFont, fillBrush, 600, MyYin)
@@ -380,6 +383,9 @@ Public Module MODprojectInfo
         MyYin = MyYin + 10
         ' Returns the height used: 14 + 40 + 30 + 35 + 10 = 129, whatever MyXo and MyYo are.
         PrintHeader = CInt(MyYin - MyYo)
+        myFont.Dispose()
+        linePen.Dispose()
+        fillBrush.Dispose()
     End Function
     ''' <summary>
     ''' Appends one record to e. P is ByRef, so the caller's record is changed too: empty text
