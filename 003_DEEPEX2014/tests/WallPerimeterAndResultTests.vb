@@ -1,0 +1,118 @@
+Imports DEEPEX2014
+Imports DEEPEX2014.MOD_WallElements
+Imports DEEPEX2014.MOD_WallResults
+Imports DEEPEX2014.MOD_WallTemplate
+Imports DEEPEX2014.MOD_WallTypeClass
+
+''' <summary>
+''' Wall results: a copy of a wall beam with its results, the ultimate shear envelope, the lever
+''' arm of wave and of total pressures, the J-end seismic stress. Wall type catalogue: a soil mix
+''' entry mapped back. Wall elements: the shear reinforcement row of the results table.
+''' </summary>
+Public Class WallPerimeterAndResultTests
+
+    ''' <summary>Wall results with nodes at the given elevations and one stage.</summary>
+    Private Shared Function Results(ParamArray EL() As Double) As WallResults
+        Dim W As New WallResults
+        Dim nd As Integer = EL.GetUpperBound(0)
+        W.RES.RedimResults(0, nd)
+        For i As Integer = 0 To nd : W.RES.EL(i) = EL(i) : Next
+        ReDim W.uWaveL(nd, 0), W.uFlowL(nd, 0), W.WpresL(nd, 0)
+        ReDim W.EQI(nd, 0), W.EQIw(nd, 0), W.QpresI(nd, 0), W.EQJ(nd, 0), W.EQJw(nd, 0), W.QpresJ(nd, 0)
+        Return W
+    End Function
+
+    <Fact>
+    Public Sub ACopiedWallBeamKeepsTheResultsOfEveryNodeAndStage()
+        Dim W As New WallBeamResults
+        W.RedimResults(1, 3)
+        W.M(3, 1) = 7.0
+        Dim W2 As WallBeamResults = Nothing
+        W.CopyTo(W2, True, False)
+        Assert.Equal(7.0, W2.M(3, 1))
+    End Sub
+
+    <Fact>
+    Public Sub TheUltimateShearEnvelopeTakesTheStageFactor()
+        ' a stage factor of 1.5 scales the shears as it does the moments
+        Dim DS As New MOD_DesignSectionClass.DesignSection
+        Dim SH As New MOD_StageHolders.StageHolder
+        SH.S.Add(New MOD_StageClass.Stage With {.FS_STR_Wall = 1.5})
+        DS.Staging.Add(SH)
+        Dim W As WallResults = Results(0, -2)
+        W.RES.VI(0, 0) = 10 : W.RES.VJ(1, 0) = -20
+        Dim V() As Double = Nothing
+        W.SetEnvelopeShears(-1, -1, V, False, True, DS)
+        Assert.Equal(15.0, V(0), 9)
+        Assert.Equal(30.0, V(1), 9)
+    End Sub
+
+    <Fact>
+    Public Sub AUniformWavePressureActsAtMidHeight()
+        Dim W As WallResults = Results(0, -4)
+        W.uWaveL(0, 0) = 10 : W.uWaveL(1, 0) = 10
+        Assert.Equal(-2.0, W.WaveFloodForceMomentCenter(0), 9)
+    End Sub
+
+    <Fact>
+    Public Sub AUniformTotalPressureActsAtMidHeight()
+        Dim W As WallResults = Results(0, -4)
+        W.WpresL(0, 0) = 10 : W.WpresL(1, 0) = 10
+        Assert.Equal(-2.0, W.TotalForceMomentCenter(0, False, -1), 9)
+    End Sub
+
+    <Fact>
+    Public Sub TheJEndStressTakesTheSeismicPressureOfItsOwnNode()
+        Dim W As WallResults = Results(0, -2, -4)
+        W.EQJ(0, 0) = 5 : W.EQJ(1, 0) = 8
+        Assert.Equal(5.0, W.TotalStressAtNode(0, 0, False, False, -1), 9)
+    End Sub
+
+    <Fact>
+    Public Sub ASoilMixWallMapsBackToTheSoilMixEntry()
+        Dim WT As New WallTypeClass
+        WT.SetWallType(WT, WallTypeClass.TYPE_SP_SoilMix)
+        If MOD_Concrete.Rebars Is Nothing Then ReDim MOD_Concrete.Rebars(0)
+        Dim W As New MOD_Walls.Wall With {.ChannelOffset = 0, .Diaphragm = {New MOD_ConcreteSections.ConcreteSection(0)}}
+        WT.PassSettingsToWall(W, New MODprojectInfo.ProjectInformation)
+        Assert.Equal(WallTypeClass.TYPE_SP_SoilMix, WT.DetermineWallTypeClassInteger(W))
+    End Sub
+
+    ''' <summary>A wall element whose stages all check shear reinforcement with passing spacing.</summary>
+    Private Shared Function ShearElement(stages As Integer) As WallElement
+        Dim n As Integer = stages - 1
+        Dim E As New WallElement
+        ReDim E.IsActive(n), E.WallProperty(n), E.Shear_ReinforcementIsChecked(n), E.Shear_MeetsSpacing(n)
+        ReDim E.Shear_MaxSpaceV(n), E.Shear_MinSpaceV(n), E.Shear_MinShearAreaCode(n), E.Shear_ShearAreaProvided(n)
+        ReDim E.Shear_MeetsMinArea(n), E.Shear_MinSize(n), E.Shear_MeetsMinSize(n)
+        For i As Integer = 0 To n
+            E.IsActive(i) = True : E.Shear_ReinforcementIsChecked(i) = True : E.Shear_MeetsSpacing(i) = True
+        Next
+        Return E
+    End Function
+
+    Private Shared Function ShearTable(E As WallElement) As String(,)
+        If MOD_Concrete.Rebars Is Nothing Then ReDim MOD_Concrete.Rebars(0)
+        Dim WSEC() As MOD_Walls.Wall = {New MOD_Walls.Wall With {.Diaphragm = {New MOD_ConcreteSections.ConcreteSection(0)}}}
+        Dim S(0, 10) As String
+        E.PassShearReinforcementToTable(S, E, 0, WSEC, 0)
+        Return S
+    End Function
+
+    <Fact>
+    Public Sub AnInactiveLastStageKeepsTheShearRowOfTheStageBefore()
+        Dim E As WallElement = ShearElement(2)
+        E.IsActive(1) = False
+        Assert.Equal("Element 0, concrete, stage 0", ShearTable(E)(0, 0))
+    End Sub
+
+    <Fact>
+    Public Sub AStagePassingTheMinSizeAfterOneFailingShowsItsOwnBarSize()
+        ' stage 0 fails the min bar size of 0.01; stage 1 passes a min size of 0.02
+        Dim E As WallElement = ShearElement(2)
+        E.Shear_MinSize(0) = 0.01 : E.Shear_MinSize(1) = 0.02 : E.Shear_MeetsMinSize(1) = True
+        Dim T As String(,) = ShearTable(E)
+        Assert.Equal(Math.Round(MOD_Concrete.Rebars(0).D, 5) & "/ " & CStr(0.02), T(0, 10))
+    End Sub
+
+End Class
