@@ -115,4 +115,50 @@ Public Class WallPerimeterAndResultTests
         Assert.Equal(Math.Round(MOD_Concrete.Rebars(0).D, 5) & "/ " & CStr(0.02), T(0, 10))
     End Sub
 
+    ''' <summary>A 3D wall beam with two nodes and one stage, its envelopes built.</summary>
+    Private Shared Function Envelopes(Setup As Action(Of WallBeamResults)) As WallBeamResults
+        Dim W As New WallBeamResults With {.Is3D = True}
+        W.RedimResults(0, 1)
+        Setup(W)
+        W.Calculate_Envelopes(0, False, False, New MODprojectInfo.ProjectInformation)
+        Return W
+    End Function
+
+    <Fact>
+    Public Sub TheOutOfPlaneShearEnvelopeTakesTheOutOfPlaneShears()
+        Dim W As WallBeamResults = Envelopes(Sub(B) B.VYI(0, 0) = 12.0)
+        Assert.Equal(12.0, W.VmaxST_YY(0), 9)
+    End Sub
+
+    <Fact>
+    Public Sub TheCriticalShearCapacityIsTheOneOfTheGoverningNode()
+        ' node 0 carries 50 on a capacity of 100; node 1, visited last, carries no shear on 80
+        Dim W As WallBeamResults = Envelopes(Sub(B)
+                                                 B.VJ(0, 0) = 50 : B.VultR(0, 0) = 100 : B.VultR(1, 0) = 80
+                                             End Sub)
+        Assert.Equal(100.0, W.VcapCritR, 9)
+    End Sub
+
+    <Fact>
+    Public Sub AJEndShearThatIsNotANumberIsClearedAndTheIEndKept()
+        Dim W As WallBeamResults = Envelopes(Sub(B)
+                                                 B.VI(0, 0) = 5 : B.VJ(0, 0) = Double.NaN
+                                             End Sub)
+        Assert.Equal({5.0, 0.0}, {W.VI(0, 0), W.VJ(0, 0)})
+    End Sub
+
+    <Fact>
+    Public Sub ASecondWallSegmentReadBackKeepsItsName()
+        ' the first segment's end marker is followed by a line break that the reader must step over
+        Dim P3 As New MOD_3D_Project.Project3D_Deep
+        Dim V As Double = 17.17, D As String = ","
+        Dim e As String = New MOD_WallPerimeters.WallSegment("T1") With {.Name = "A"}.ToString(D, V, P3) &
+                          New MOD_WallPerimeters.WallSegment("T2") With {.Name = "B"}.ToString(D, V, P3)
+        Dim n As Integer = 0
+        Dim R As New MOD_WallPerimeters.WallSegment("")
+        R.StringToWallSegment(e, n, D, V, P3)
+        R.StringToWallSegment(e, n, D, V, P3)
+        Assert.Equal("B", R.Name)
+    End Sub
+
 End Class
