@@ -6,8 +6,10 @@ Imports DEEPEX2014.MOD_WallTypeClass
 
 ''' <summary>
 ''' Wall results: a copy of a wall beam with its results, the ultimate shear envelope, the lever
-''' arm of wave and of total pressures, the J-end seismic stress. Wall type catalogue: a soil mix
-''' entry mapped back. Wall elements: the shear reinforcement row of the results table.
+''' arm of wave and of total pressures, the J-end seismic stress, the 3D shear envelopes and the
+''' critical shear capacity. Wall type catalogue: a soil mix entry mapped back. Wall elements: the
+''' shear reinforcement row of the results table. Wall perimeters: segments read back, the
+''' closing segment of a range and the names of reset wall items.
 ''' </summary>
 Public Class WallPerimeterAndResultTests
 
@@ -159,6 +161,37 @@ Public Class WallPerimeterAndResultTests
         R.StringToWallSegment(e, n, D, V, P3)
         R.StringToWallSegment(e, n, D, V, P3)
         Assert.Equal("B", R.Name)
+    End Sub
+
+    <Fact>
+    Public Sub AClosedRangeEndingOnItsStartNodeGetsNoClosingSegment()
+        ' points 0, 1 and 2 sit on nodes 0, 1 and 0: the range is already closed
+        Dim P3 As New MOD_3D_Project.Project3D_Deep
+        Dim PER As New MOD_Perimeters3D.Perimeter3D(False)
+        For Each N As Integer In {0, 1, 0}
+            PER.PTS.Add(New MOD_Perimeters3D.PerimeterPointInfo With {.N1 = N})
+        Next
+        Dim WP As New MOD_WallPerimeters.WallPerimeter(False, P3)
+        WP.SetFromPerimeter(PER, 0, 0, 0, 0, 0, P3, 0, 2, True)
+        Assert.Equal(2, WP.SEGS.Count)
+    End Sub
+
+    <Fact>
+    Public Sub WallItemsResetOnASegmentTakeTheirOwnNumbers()
+        Dim keep = MOD_3D_Project.Project3D
+        Try
+            Dim P3 As New MOD_3D_Project.Project3D_Deep
+            P3.WallSections = {New MOD_Walls.Wall}
+            MOD_3D_Project.Project3D = P3
+            Dim NN As New List(Of MOD_NodeClass.NODE) From {New MOD_NodeClass.NODE(False), New MOD_NodeClass.NODE(False) With {.X = 10}}
+            Dim SEG As New MOD_WallPerimeters.WallSegment("T") With {.Name = "W"}
+            SEG.EndPT.N1 = 1
+            Dim MyI As MODprojectInfo.ProjectInformation
+            SEG.ResetItemsFromDSwall(New MOD_Walls.Wall With {.S = 5}, NN, Nothing, MyI, True, True, 0)
+            Assert.Equal({"W_0", "W_1", "W_2"}, SEG.Items.ItemList.Select(Function(x) x.Name).ToArray())
+        Finally
+            MOD_3D_Project.Project3D = keep
+        End Try
     End Sub
 
 End Class
