@@ -384,7 +384,7 @@ Partial Public Class WallElement
         ' selects their column directly.
         Draw_NewDoublePointGraph(g, MyN, VI, VJ, EL, WS, MyG, DrawResultsSettings(9), SCLDraw, X, Xo, Yo, Show_MinMax, MyStr, DrawResultsSettings(9).CustomType, DrawResultsSettings(9).MyFillBrush, False, MyGS, 1, MyFont) ' use the capacities for rails with springs
         ' get the capacities directly from Vult
-        If Not Show_CapacityV Then Exit Sub  ' GET OUT IF NOT REQUESTED
+        If Not Show_CapacityV Then grP.Dispose() : brRG.Dispose() : azure.Dispose() : Exit Sub  ' GET OUT IF NOT REQUESTED
         ' Ora verifichiamo le capacità a estendimento libero 
         ' determine max and min stress ratio values and pointers
         Dim minVL As Double : Dim MinVR As Double
@@ -448,6 +448,7 @@ Partial Public Class WallElement
             End If
         End If
 
+        grP.Dispose() : brRG.Dispose() : azure.Dispose()
     End Sub
     Public Sub Draw_ShearEnvelope(ByRef g As Graphics, ByRef MyWW As WallElement, ByVal MyG As MODgraphs.GraphSetting, ByVal SCLDraw As Double, ByVal Xo As Double, ByVal Yo As Double, ByRef MyGS As MODgraphs.GraphSetting, ByRef MyFont As System.Drawing.Font, ByRef ShowMaxMinB As Boolean, ByRef MyST As MOD_StageClass.Stage, ByRef WSEC() As MOD_Walls.Wall, ByRef MyN As Integer, ByRef DS As MOD_DesignSectionClass.DesignSection)
         Dim i, A, la, nn, nnV As Int32
@@ -502,6 +503,7 @@ Partial Public Class WallElement
 #End Region
 
         MOD_DrawDeepEX2D.DrawResultsSettings(9).UseLine = useLineOld
+        grLine.Dispose() : azure.Dispose() : brRG.Dispose()
 
     End Sub
 
