@@ -9,7 +9,8 @@ Imports DEEPEX2014.MOD_WallTypeClass
 ''' arm of wave and of total pressures, the J-end seismic stress, the 3D shear envelopes and the
 ''' critical shear capacity. Wall type catalogue: a soil mix entry mapped back. Wall elements: the
 ''' shear reinforcement row of the results table. Wall perimeters: segments read back, the
-''' closing segment of a range and the names of reset wall items.
+''' closing segment of a range, the names of reset wall items and the stages of a segment that
+''' gets a wall element.
 ''' </summary>
 Public Class WallPerimeterAndResultTests
 
@@ -192,6 +193,17 @@ Public Class WallPerimeterAndResultTests
         Finally
             MOD_3D_Project.Project3D = keep
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub AddingAWallElementFromAStageLeavesTheSegmentStagesAlone()
+        ' the segment is taken out at stage 3; an element added from stage 4 must not bring it back
+        Dim P3 As New MOD_3D_Project.Project3D_Deep
+        P3.NODES.Add(New MOD_NodeClass.NODE(False))
+        Dim SEG As New MOD_WallPerimeters.WallSegment("T")
+        SEG.StageManager.DeactivateFromStage(3)
+        SEG.AddWallElementToTop(P3, 0, True, 5, 4)
+        Assert.False(SEG.IsActive(4))
     End Sub
 
 End Class
