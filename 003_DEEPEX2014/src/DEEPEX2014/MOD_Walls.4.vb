@@ -356,7 +356,7 @@ Partial Module MOD_Walls
         S.Zxx = MySheet.Sxx * MySpacing
         If AllowPlasticZxx = True Then
             If MySheet.Zxx <= 0 Then
-                S.Zxx = SheetPilePlasticSectionModulus(MySheet, MyI)
+                S.Zxx = SheetPilePlasticSectionModulus(MySheet, MyI) * MySpacing
             Else
                 S.Zxx = MySheet.Zxx * MySpacing
             End If
