@@ -396,23 +396,23 @@ Partial Module MOD_Walls
                     MyWres.StressCheck(j, MyN) = Math.Max(MyWres.StressCheckM(j, MyN), axial)
                 End If
 
-                ' Same minimum-moment comparison as the 3D GFRP branch. MultL and MultR still hold
-                ' their values from before this pass.
-                If Math.Abs(MyWres.M(j, MyN)) > Math.Min(Mall(MyWres.SlabIndex(j)), MyWres.MultL(j, MyN) / FS) Then
-                    Ratio = Math.Abs(MyWres.M(j, MyN)) / Math.Min(Mall(MyWres.SlabIndex(j)), MyWres.MultL(j, MyN) / FS)
-                    If Double.IsNaN(Ratio) Then Ratio = 100.0
-                    MyWres.StressCheck(j, MyN) = Math.Max(MyWres.StressCheck(j, MyN), Ratio)
-                    MyWres.StressCheckM(j, MyN) = Ratio
-                End If
-                If Math.Abs(MyWres.M(j, MyN)) > Math.Min(Mall(MyWres.SlabIndex(j)), MyWres.MultR(j, MyN) / FS) Then
-                    Ratio = Math.Abs(MyWres.M(j, MyN)) / Math.Min(Mall(MyWres.SlabIndex(j)), MyWres.MultR(j, MyN) / FS)
-                    If Double.IsNaN(Ratio) Then Ratio = 100.0
-                    MyWres.StressCheck(j, MyN) = Math.Max(MyWres.StressCheck(j, MyN), Ratio)
-                    MyWres.StressCheckM(j, MyN) = Ratio
-                End If
-
                 MyWres.MultL(j, MyN) = Myrl / FS
                 MyWres.MultR(j, MyN) = Msl / FS
+
+                ' Same minimum-moment comparison as the 3D GFRP branch, on this pass's MultL and
+                ' MultR, already divided by FS.
+                If Math.Abs(MyWres.M(j, MyN)) > Math.Min(Mall(MyWres.SlabIndex(j)), MyWres.MultL(j, MyN)) Then
+                    Ratio = Math.Abs(MyWres.M(j, MyN)) / Math.Min(Mall(MyWres.SlabIndex(j)), MyWres.MultL(j, MyN))
+                    If Double.IsNaN(Ratio) Then Ratio = 100.0
+                    MyWres.StressCheck(j, MyN) = Math.Max(MyWres.StressCheck(j, MyN), Ratio)
+                    MyWres.StressCheckM(j, MyN) = Ratio
+                End If
+                If Math.Abs(MyWres.M(j, MyN)) > Math.Min(Mall(MyWres.SlabIndex(j)), MyWres.MultR(j, MyN)) Then
+                    Ratio = Math.Abs(MyWres.M(j, MyN)) / Math.Min(Mall(MyWres.SlabIndex(j)), MyWres.MultR(j, MyN))
+                    If Double.IsNaN(Ratio) Then Ratio = 100.0
+                    MyWres.StressCheck(j, MyN) = Math.Max(MyWres.StressCheck(j, MyN), Ratio)
+                    MyWres.StressCheckM(j, MyN) = Ratio
+                End If
 
             Next j
         End If
