@@ -272,7 +272,7 @@ Partial Module MOD_Walls
                 If (MyP(i) <> 0) Then
 
                     MOD_Slabs.DetermineAllowableMomentsFromEnvelope(MyCSec(MyW.SlabIndex(i)), MM, MI, MyP(i), True)
-                    df = WALL_STR_CHECK(MyW.M(i, MyN), MM, MM, FSX)
+                    df = WALL_STR_CHECK(MyW.M(i, MyN), MM, If(MyCSec(MyW.SlabIndex(i)).UseUserRebars, MI, MM), FSX)
                     MyW.StressCheckM(i, MyN) = df
                     MyCSec(W).DetermineAllowableAxialAndMomentsFromEnvelopeAndLoadVector(MyCSec(MyW.SlabIndex(i)), Pm, Mm1, Ma, Ma1, MyW.M(i, MyN), MyP(i), False)
 
