@@ -222,7 +222,7 @@ Partial Module MOD_Walls
                 'CHECK 2- COMPRESSION/TENSION CAPACITY
                 If MyP(j) <> 0 Then
                     DetermineAllowableMomentsFromEnvelope(SC(MyW.SlabIndex(j)), Myrl, Msl, MyP(j))
-                    YY = WALL_STR_CHECK(MyW.M(j, MyN), Myrl, Myrl, FSgfrp)
+                    YY = WALL_STR_CHECK(MyW.M(j, MyN), Myrl, If(SC(MyW.SlabIndex(j)).UseUserRebars, Msl, Myrl), FSgfrp)
                     MyW.StressCheckM(j, MyN) = YY     'CHECK THAT CORRESPONDING BENDING CAPACITY RATIO
                     SC(ad).DetermineAllowableAxialAndMomentsFromEnvelopeAndLoadVector(SC(MyW.SlabIndex(j)), Nrl, Mrl, Vrl, Vs, MyW.M(j, MyN), MyP(j), False)
                     Try
