@@ -293,11 +293,18 @@ Partial Module MOD_Walls
 
                 Dim D1 As Double
 
-                ' This reads MultL and MultR as they were on entry, before they are overwritten
-                ' below, so this check must stay ahead of that step. The limit is the smaller of
-                ' the cracking-based minimum moment and the stored capacity over FS.
-                If Math.Abs(MyW.M(i, MyN)) > Math.Min(MYDCbase(MyW.SlabIndex(i)), MyW.MultL(i, MyN) / FS) Then
-                    D1 = Math.Abs(MyW.M(i, MyN)) / Math.Min(MYDCbase(MyW.SlabIndex(i)), MyW.MultL(i, MyN) / FS)
+                If (MyCSec(MyW.SlabIndex(i)).UseUserRebars = True) Then
+                    MyW.MultR(i, MyN) = MM / FSX
+                    MyW.MultL(i, MyN) = MI / FSX
+                Else
+                    MyW.MultR(i, MyN) = MM / FSX
+                    MyW.MultL(i, MyN) = MM / FSX
+                End If
+
+                ' MultL and MultR hold this pass's capacities, already divided by FS. The limit is
+                ' the smaller of the cracking-based minimum moment and that capacity.
+                If Math.Abs(MyW.M(i, MyN)) > Math.Min(MYDCbase(MyW.SlabIndex(i)), MyW.MultL(i, MyN)) Then
+                    D1 = Math.Abs(MyW.M(i, MyN)) / Math.Min(MYDCbase(MyW.SlabIndex(i)), MyW.MultL(i, MyN))
 
                     ' 0/0 gives NaN, which is recorded as a ratio of 100.
                     If Double.IsNaN(D1) Then
@@ -308,8 +315,8 @@ Partial Module MOD_Walls
                     MyW.StressCheckM(i, MyN) = D1
                 End If
                 ' If both sides exceed their limits, StressCheckM keeps this later ratio.
-                If Math.Abs(MyW.M(i, MyN)) > Math.Min(MYDCbase(MyW.SlabIndex(i)), MyW.MultR(i, MyN) / FS) Then
-                    D1 = Math.Abs(MyW.M(i, MyN)) / Math.Min(MYDCbase(MyW.SlabIndex(i)), MyW.MultR(i, MyN) / FS)
+                If Math.Abs(MyW.M(i, MyN)) > Math.Min(MYDCbase(MyW.SlabIndex(i)), MyW.MultR(i, MyN)) Then
+                    D1 = Math.Abs(MyW.M(i, MyN)) / Math.Min(MYDCbase(MyW.SlabIndex(i)), MyW.MultR(i, MyN))
 
                     If Double.IsNaN(D1) Then
                         D1 = 100
@@ -317,14 +324,6 @@ Partial Module MOD_Walls
 
                     MyW.StressCheck(i, MyN) = Math.Max(MyW.StressCheck(i, MyN), D1)
                     MyW.StressCheckM(i, MyN) = D1
-                End If
-
-                If (MyCSec(MyW.SlabIndex(i)).UseUserRebars = True) Then
-                    MyW.MultR(i, MyN) = MM / FSX
-                    MyW.MultL(i, MyN) = MI / FSX
-                Else
-                    MyW.MultR(i, MyN) = MM / FSX
-                    MyW.MultL(i, MyN) = MM / FSX
                 End If
 
             Next
