@@ -656,7 +656,7 @@ Public Sub Vcapacity_PlainPileWall(ByRef MyN As Integer, ByRef MyW As Wall, ByRe
                             DidRedesignHappen = Redesign_ReinforcedPileWall(MyWsec, ST, TopWallIndex, BottomWallIndex, Stage_ID_M, Stage_ID_N, Lu1, Lu2,
                                DS.MySteelCode, MyR, MyI, MyWres, P3)
                         Else
-                            DidRedesignHappen = Redesign_PlainConcreteWall(MyWsec, TopWallIndex, BottomWallIndex, Stage_ID_N, Stage_ID_M, ST, MyI.UnitSystem, MyI, MyWres)
+                            DidRedesignHappen = Redesign_PlainConcreteWall(MyWsec, TopWallIndex, BottomWallIndex, Stage_ID_M, Stage_ID_N, ST, MyI.UnitSystem, MyI, MyWres)
 
                         End If
                     End If
@@ -672,7 +672,7 @@ Public Sub Vcapacity_PlainPileWall(ByRef MyN As Integer, ByRef MyW As Wall, ByRe
                             DidRedesignHappen = Redesign_ReinforcedPileWall(MyWsec, ST, TopWallIndex, BottomWallIndex, Stage_ID_M, Stage_ID_N, Lu1, Lu2,
                                    DS.MySteelCode, MyR, MyI, MyWres, P3)
                         Else
-                            DidRedesignHappen = Redesign_PlainConcreteWall(MyWsec, TopWallIndex, BottomWallIndex, Stage_ID_N, Stage_ID_M, ST, MyI.UnitSystem, MyI, MyWres)
+                            DidRedesignHappen = Redesign_PlainConcreteWall(MyWsec, TopWallIndex, BottomWallIndex, Stage_ID_M, Stage_ID_N, ST, MyI.UnitSystem, MyI, MyWres)
                         End If
                     End If
 
