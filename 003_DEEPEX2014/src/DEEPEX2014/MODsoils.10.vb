@@ -150,7 +150,7 @@ Partial Module MODsoils
     ''' </summary>
     Public Function EstimateFrictionFromSPT_Kullhawy_Mayne_1990(ByRef N60 As Double, ByRef IsRAD As Boolean, ByRef MySVE As Double, ByRef MyXL As MOD_XmlResults.MyXML_Result, ByRef PA As Double) As Double
         Dim PHImed As Double
-        PHImed = System.Math.Pow(System.Math.Atan(N60 / (12.2 + (20.3 * (MySVE / PA)))), 0.34)
+        PHImed = System.Math.Atan(System.Math.Pow(N60 / (12.2 + (20.3 * (MySVE / PA))), 0.34))
         If IsRAD = False Then
             PHImed *= 180 / Math.PI
         End If
@@ -163,7 +163,7 @@ Partial Module MODsoils
         Else
             DegRad = "rad"
         End If
-        MyXL.Add_ThreeParameterMerge(GREEK_PHI, "", "[tan", "", "-1", "(", "", "m", "2", "", ")]", "", "", "0.34", "", Math.Round(PHImed, 3), DegRad)
+        MyXL.Add_ThreeParameterMerge(GREEK_PHI, "", "tan", "", "-1", "[(", "", "m", "2", "", ")", "", "", "0.34", "]", Math.Round(PHImed, 3), DegRad)
         Return PHImed
     End Function
     Public Function EstimateFrictionFromSPT_Sabatini_2002(ByRef N160 As Double, ByRef IsRAD As Boolean, ByRef MySVE As Double, ByRef MyXL As MOD_XmlResults.MyXML_Result, ByRef PA As Double) As Double
@@ -340,11 +340,10 @@ Partial Module MODsoils
             CnExp = 1
         End If
         ' The floor on the stress keeps shallow or zero stresses from inflating the correction. It
-        ' is rescaled together with Patm.
+        ' already carries ConvG, so only Patm is rescaled.
         Dim SVmin As Double = SL.gd * MyI.ConvG * 7.5
         If MyI.UnitSystem <> 1 Then
             Patm *= UnitConvert(0).S / UnitConvert(MyI.UnitSystem - 1).S
-            SVmin *= UnitConvert(0).S / UnitConvert(MyI.UnitSystem - 1).S
         End If
         SVmin = System.Math.Max(SVmin, SVeff1)
         N160 = N60 * (System.Math.Sqrt(Patm / SVmin) ^ CnExp)
@@ -560,7 +559,7 @@ Partial Module MODsoils
             If s.Su / s.gt <= 10 Then
                 p1 = 0.04
                 p2 = 0.02
-            ElseIf s.Su / s.gt >= 10 And s.Su <= 20 Then
+            ElseIf s.Su / s.gt >= 10 And s.Su / s.gt <= 20 Then
                 p1 = 0.03
                 p2 = 0.015
             Else
