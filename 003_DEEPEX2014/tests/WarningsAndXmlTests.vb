@@ -1,0 +1,56 @@
+Imports DEEPEX2014
+
+''' <summary>
+''' Soil estimates from SPT and undrained strength (Kulhawy-Mayne friction angle, lateral pressure
+''' band of a clay), the SI unit system's cover factor, a saved node array read back, and the
+''' YieldPoint attributes that fail to parse.
+''' </summary>
+Public Class WarningsAndXmlTests
+
+    <Fact>
+    Public Sub KulhawyMayneRaisesTheRatioToThePowerBeforeTheArcTangent()
+        ' N60 20, sv'/pa 1: atan((20 / 32.5)^0.34) = 40.29 deg; the power was taken of the angle
+        Dim PHI = MODsoils.EstimateFrictionFromSPT_Kullhawy_Mayne_1990(20.0, False, 1.0, New MOD_XmlResults.MyXML_Result, 1.0)
+        Assert.Equal(40.292, PHI, 3)
+    End Sub
+
+    <Fact>
+    Public Sub AClayWithSuOverUnitWeightBetweenTenAndTwentyTakesTheMiddleBand()
+        ' Su 30 over unit weight 2 is 15; the raw Su of 30 was compared with 20
+        Dim MyI As MODprojectInfo.ProjectInformation
+        MODprojectInfo.ResetProjectInfo(MyI, 1)
+        Dim S As New MODsoils.Soil With {.SoilType = 1, .Su = 30, .gt = 2}
+        Dim p1, p2 As Double
+        MODsoils.Soil_EstPressProp(S, p1, p2, 10.0, MyI)
+        Assert.Equal(0.03, p1)
+        Assert.Equal(0.015, p2)
+    End Sub
+
+    <Fact>
+    Public Sub TheSIUnitSystemTakesCoversInMetresAfterAnotherSystem()
+        ' the US system's 1/12 stayed on after a switch to system 6 (all lengths in m)
+        Dim MyI As MODprojectInfo.ProjectInformation
+        MODprojectInfo.ResetProjectInfo(MyI, 1)
+        MODprojectInfo.ResetProjectInfo(MyI, 6)
+        Assert.Equal(1.0, MyI.ConvDC)
+    End Sub
+
+    <Fact>
+    Public Sub ASavedNodeArrayIsReadBack()
+        ' the array slots were never created, so the first point threw
+        Dim doc As New Xml.XmlDocument
+        doc.LoadXml("<N><Npoints>0</Npoints><Point ID='0'><NAME>A</NAME><X>1.5</X><Y>2</Y><Z>3</Z></Point></N>")
+        Dim s() As MOD_NodeClass.NODE = Nothing
+        MOD_XML.ReadNodearrayXML(doc.DocumentElement.ChildNodes, s)
+        Assert.Equal("A", s(0).Name)
+        Assert.Equal(1.5, s(0).X)
+    End Sub
+
+    <Fact>
+    Public Sub YieldPointAttributesThatFailToParseKeepTheStoredValues()
+        ' a non-numeric depth gave 0 and a date in another format gave year 1
+        Assert.Equal(12.5, MOD_YIELDPOINT.YieldPointConnect.ParseDoubleAttribute("n/a", 12.5))
+        Assert.Equal(Today, MOD_YIELDPOINT.YieldPointConnect.ParseYieldPointDate("17/12/2026"))
+    End Sub
+
+End Class
