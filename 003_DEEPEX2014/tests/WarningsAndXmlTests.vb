@@ -1,11 +1,33 @@
 Imports DEEPEX2014
 
 ''' <summary>
-''' Soil estimates from SPT and undrained strength (Kulhawy-Mayne friction angle, lateral pressure
-''' band of a clay), the SI unit system's cover factor, a saved node array read back, and the
-''' YieldPoint attributes that fail to parse.
+''' The right wall's cantilever warning, soil estimates from SPT and undrained strength
+''' (Kulhawy-Mayne friction angle, lateral pressure band of a clay), the SI unit system's cover
+''' factor, a saved node array read back, and the YieldPoint attributes that fail to parse.
 ''' </summary>
 Public Class WarningsAndXmlTests
+
+    <Fact>
+    Public Sub ARightWallWithFewerLeftGradePointsGetsItsCantileverWarning()
+        ' the right wall's left grade was read at the first wall's last index, which threw and
+        ' ended the check before the right wall's 6 retained height was compared with 4.5
+        Dim DS As New MOD_DesignSectionClass.DesignSection With {.UseRightWall = True}
+        For k = 0 To 1
+            DS.Staging.Add(New MOD_StageHolders.StageHolder)
+            DS.Staging(k).S.Add(New MOD_StageClass.Stage)
+        Next
+        DS.Staging(0).S(0).SurfaceL = {New ModMain.Dpoint With {.X = -10}, New ModMain.Dpoint With {.X = 0}}
+        DS.Staging(0).S(0).SurfaceR = {New ModMain.Dpoint With {.X = 1}}
+        DS.Staging(1).S(0).SurfaceL = {New ModMain.Dpoint With {.X = 2}}
+        DS.Staging(1).S(0).SurfaceR = {New ModMain.Dpoint With {.X = 3, .Y = -6}}
+        Dim STW As New List(Of MOD_Warnings.Warning)
+        For k = 0 To 99
+            STW.Add(New MOD_Warnings.Warning With {.BaseID = k, .Comparison = "1", .ValueRec = "4.5"})
+        Next
+        Dim W As New List(Of MOD_Warnings.Warning)
+        MOD_Warnings.Warnings_Cantilever(DS, W, STW, 0)
+        Assert.Equal(1, W.Single(Function(x) x.BaseID = 25).WLindex)
+    End Sub
 
     <Fact>
     Public Sub KulhawyMayneRaisesTheRatioToThePowerBeforeTheArcTangent()
