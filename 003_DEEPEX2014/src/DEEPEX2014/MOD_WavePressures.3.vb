@@ -128,7 +128,7 @@ Partial Module MOD_WavePressures
                         X_singular2 = X
                         X = X + Xnear * Lwave
                         X = Math.Min(X, S.GetRightXLimit)
-                        X_singular2 = X + Xfar * Hs
+                        X_singular2 = X_singular2 + Xfar * Hs
                     End If
                     MyXML.Add_SimpleEqual("x", "far", Math.Round(X, 3), DS.ProjectInfo.UnitL & " at far distance (2.5 times wave length)")
                     MyXML.Add_SimpleEqual("x", "front", Math.Round(X_singular2, 3), DS.ProjectInfo.UnitL & " at front berm if present (5 times wave length)")
