@@ -181,7 +181,7 @@ Partial Module MOD_WavePressures
                 ' Option 4 scales Hs by 1.5.
                 Case 4
                     If MyXML IsNot Nothing Then
-                        MyXML.Add_TwoParameterMultiply("H", "inc", "1.5", "", "H", "s", Round(Hs, 3), MyI.UnitL & " from ASCE 7-22")
+                        MyXML.Add_TwoParameterMultiply("H", "inc", "1.5", "", "H", "s", Round(1.5 * Hs, 3), MyI.UnitL & " from ASCE 7-22")
                     End If
                     Return 1.5 * Hs
                 Case Else
