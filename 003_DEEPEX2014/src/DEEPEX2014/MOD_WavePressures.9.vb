@@ -208,7 +208,7 @@ Partial Module MOD_WavePressures
                     If myxml IsNot Nothing Then myxml.Add_TwoParameterMultiply("H", "des", " ", "", "H", "s", Math.Round(Hs, 3), " according to Rock manual for rough slopes-explicit equations")
                     Return Hs
                 Case WAVEPRESSURE_WAVERUNUPMETHOD.WaveRunup_RomanEtAl2020
-                    If myxml IsNot Nothing Then myxml.Add_TwoParameterMultiply("H", "des", " ", "", "H", "i", Math.Round(Hs, 3), " according to Pianc 1997")
+                    If myxml IsNot Nothing Then myxml.Add_TwoParameterMultiply("H", "des", " ", "", "H", "i", Math.Round(Hi, 3), " according to Pianc 1997")
                     Return Hi
                 Case Else
                     Return Hs
