@@ -59,9 +59,9 @@ Partial Module MOD_WavePressures
                     ' An upper bound above 1 means at least three surface points. With fewer, the
                     ' berm angle and HB are not taken from the surface.
                     If count > 1 Then
-                        For i As Integer = count - 1 To 1 Step -1     ' //start from the last point until the 2nd point
+                        For i As Integer = count - 1 To 0 Step -1     ' //start from the last point until the first point
 
-                            ' The scan runs from the second-last point down to index 1 and stops
+                            ' The scan runs from the second-last point down to index 0 and stops
                             ' at the first point lower than the one after it. If none is found,
                             ' the index stays -1 and the angle falls back to alphaMain.
                             If Math.Round(DS.Staging(Windex).S(MyN).SurfaceL(i).Y, 4) < Math.Round(DS.Staging(Windex).S(MyN).SurfaceL(i + 1).Y, 4) Then ' //LOOK FOR THE FIRST '//point (starting from toe) that is lower than next one which is the deepest one
