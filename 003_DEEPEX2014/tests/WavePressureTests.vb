@@ -68,4 +68,18 @@ Public Class WavePressureTests
         Assert.Equal(20.0, width, 9)
     End Sub
 
+    <Fact>
+    Public Sub CompositeWallWithoutBreakingOvertopsByEq650()
+        ' File > New's section, left side, ground flat at the toe: water 10 above it, floor 5
+        ' (rat.1 = 0.5, a composite wall), Hmo 2 and L 30 give v2 = 10 x 5 / 60 = 0.83, 0.65 or
+        ' more, so the waves do not break and Eq. 6-50 (code 3) applies, not Eq. 6-53 or 6-54
+        Dim start As New FormHandlersTests()
+        Dim DS = MOD_3D_Project.Project3D.DesignSections(0)
+        Dim W As New WaveAnalysisSettings With {.EuroTopEquation = 1, .InfluenceOfForeshore = 1, .Hmo = 2.0, .L = 30.0}
+        Dim y0 = DS.Staging(0).S(0).SurfaceL(0).Y
+        Dim eq As Integer
+        W.OvertopFlowRate(0, DS, 0, y0 + 10.0, y0 + 5.0, New MOD_XmlResults.MyXML_Result, -1, eq, MOD_3D_Project.Project3D)
+        Assert.Equal(3, eq)
+    End Sub
+
 End Class
