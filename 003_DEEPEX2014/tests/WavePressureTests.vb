@@ -82,4 +82,17 @@ Public Class WavePressureTests
         Assert.Equal(3, eq)
     End Sub
 
+    <Fact>
+    Public Sub HighMoundWithHsStarOfExactly06IsBroken()
+        ' File > New's section with a plain left slope 4 high to the wall, water 5 above its toe:
+        ' hb* = 4 / 5 = 0.8 (high mound) and Hs* = 3 / 5 = 0.6, so the waves are broken (code 14);
+        ' exactly 0.6 matched no branch and gave 0
+        Dim start As New FormHandlersTests()
+        Dim DS = MOD_3D_Project.Project3D.DesignSections(0)
+        Dim xw = DS.Staging(0).MyWall.X
+        DS.Staging(0).S(0).SurfaceL = {P(xw - 20, -4), P(xw - 10, -2), P(xw, 0)}
+        Dim W As New WaveAnalysisSettings With {.Hsi = 3.0}
+        Assert.Equal(WaveAnalysisSettings.DesignMethod_Blackmore, W.PROVERBS_METHOD(0, DS, 0, 1.0, 0.0, New MOD_XmlResults.MyXML_Result, -1, MOD_3D_Project.Project3D))
+    End Sub
+
 End Class
