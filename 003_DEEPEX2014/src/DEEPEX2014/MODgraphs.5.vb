@@ -292,7 +292,7 @@ Partial Module MODgraphs
 				If ii >= 3 Then Exit Do
 			Loop
 			'non esiste neppure se Xmin=0 e Xmax = Majorgrid modifica anche Xmax
-			MyG.Xmax = (Math.Abs((MyG.Xmax - MyG.Xmin) / MyG.MajorGridX) - Int((MyG.Xmax - MyG.Xmin) / MyG.MajorGridX)) * MyG.MajorGridX + MyG.Xmax
+			MyG.Xmax = MyG.Xmin + Math.Ceiling(Math.Abs((MyG.Xmax - MyG.Xmin) / MyG.MajorGridX) - 0.000001) * MyG.MajorGridX
 			
 			'ridimensiono in modo da visualizzare 2 o 4 Major Grid ma in un intervallo + ampio
 			If ii > 0 Then
@@ -474,8 +474,8 @@ Partial Module MODgraphs
 				If ii >= 3 Then Exit Do
 			Loop
 			' This applies the same Ymax adjustment as the X axes. For example, Ymin 0, Ymax 9 and
-			' MajorGridY 4 give Ymax 10.
-			MyG.Ymax = (Math.Abs((MyG.Ymax - MyG.Ymin) / MyG.MajorGridY) - Int((MyG.Ymax - MyG.Ymin) / MyG.MajorGridY)) * MyG.MajorGridY + MyG.Ymax
+			' MajorGridY 4 give Ymax 12.
+			MyG.Ymax = MyG.Ymin + Math.Ceiling(Math.Abs((MyG.Ymax - MyG.Ymin) / MyG.MajorGridY) - 0.000001) * MyG.MajorGridY
 			
 			
 			If ii > 0 Then
@@ -577,7 +577,7 @@ Partial Module MODgraphs
 				ii = ii + 1
 				If ii >= 3 Then Exit Do
 			Loop
-			MyG.Ymax = (Math.Abs((MyG.Ymax - MyG.Ymin) / MyG.MajorGridY) - Int((MyG.Ymax - MyG.Ymin) / MyG.MajorGridY)) * MyG.MajorGridY + MyG.Ymax
+			MyG.Ymax = MyG.Ymin + Math.Ceiling(Math.Abs((MyG.Ymax - MyG.Ymin) / MyG.MajorGridY) - 0.000001) * MyG.MajorGridY
 			
 			
 			If ii > 0 Then
@@ -734,7 +734,7 @@ Partial Module MODgraphs
 				ii = ii + 1
 				If ii >= 3 Then Exit Do
 			Loop
-			MyG.Xmax = (Math.Abs((MyG.Xmax - MyG.Xmin) / MyG.MajorGridX) - Int((MyG.Xmax - MyG.Xmin) / MyG.MajorGridX)) * MyG.MajorGridX + MyG.Xmax
+			MyG.Xmax = MyG.Xmin + Math.Ceiling(Math.Abs((MyG.Xmax - MyG.Xmin) / MyG.MajorGridX) - 0.000001) * MyG.MajorGridX
 			
 			
 			If ii > 0 Then
