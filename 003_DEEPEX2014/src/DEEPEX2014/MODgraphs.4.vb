@@ -671,6 +671,7 @@ Partial Module MODgraphs
 
         MIDY = MyY0 + 5
         LPX = MyX0 + 25
+        MyPen.Dispose()
 
         For h = 0 To Total_Series
 
@@ -689,6 +690,9 @@ Partial Module MODgraphs
 
 
         Next
+        fonte1.Dispose()
+        brush1.Dispose()
+        brush2.Dispose()
     End Sub
 
 
