@@ -317,6 +317,8 @@ Partial Module MODgraphs
 
 
         End Select
+        MyPen.Dispose()
+        MyBrush.Dispose()
 
     End Sub
 
