@@ -526,18 +526,20 @@ Namespace DEEPEX2014
                         g.DrawString(txt, MyFont, brush1, xt - linesize, yt0 - 7)
                     End If
                     If MyG.UseMinorTickY And Y > MyG.Ymin Then
-                        ' This branch has no Ymin check, so each minor span always reaches a full
-                        ' major interval below Y.
                         For s2 = Y - MyG.MinorGridY To Y - MyG.MajorGridY + MyG.MinorGridY Step -MyG.MinorGridY
-                            yt0 = Yo + (s2 - MyG.Ymin) * scaleY
-                            g.DrawLine(xaxispen, xt, yt0, xt2, yt0)
+                            If s2 > MyG.Ymin Then
+                                yt0 = Yo + (s2 - MyG.Ymin) * scaleY
+                                g.DrawLine(xaxispen, xt, yt0, xt2, yt0)
+                            End If
                         Next s2
 
                     End If
                     If MyG.UseMinorGridY And Y > MyG.Ymin Then
                         For s2 = Y - MyG.MinorGridY To Y - MyG.MajorGridY + MyG.MinorGridY Step -MyG.MinorGridY
-                            yt0 = Yo + (s2 - MyG.Ymin) * scaleY
-                            g.DrawLine(minor_gridpenY, xt, yt0, xtEnd, yt0)
+                            If s2 > MyG.Ymin Then
+                                yt0 = Yo + (s2 - MyG.Ymin) * scaleY
+                                g.DrawLine(minor_gridpenY, xt, yt0, xtEnd, yt0)
+                            End If
                         Next s2
 
                     End If
