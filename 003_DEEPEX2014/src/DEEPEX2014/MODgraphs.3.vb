@@ -382,16 +382,20 @@ EndXaxis:
                 If MyG.UseMinorTickY Then
                     If Yaxis > MyG.Ymin Then
                         For i = Yaxis - MyG.MinorGridY To Yaxis - MyG.MajorGridY + MyG.MinorGridY Step -MyG.MinorGridY
-                            Yaxis_ = Yo + (MyG.Ymax - i) * SCLy
-                            g.DrawLine(MyPen, Xt, Yaxis_, Y_, Yaxis_)
+                            If i >= MyG.Ymin Then
+                                Yaxis_ = Yo + (MyG.Ymax - i) * SCLy
+                                g.DrawLine(MyPen, Xt, Yaxis_, Y_, Yaxis_)
+                            End If
                         Next
                     End If
                 End If
                 If MyG.UseMinorGridY Then
                     If Yaxis > MyG.Ymin Then
                         For i = Yaxis - MyG.MinorGridY To Yaxis - MyG.MajorGridY + MyG.MinorGridY Step -MyG.MinorGridY
-                            Yaxis_ = Yo + (MyG.Ymax - i) * SCLy
-                            g.DrawLine(PenOut, Xt, Yaxis_, cnt, Yaxis_)
+                            If i >= MyG.Ymin Then
+                                Yaxis_ = Yo + (MyG.Ymax - i) * SCLy
+                                g.DrawLine(PenOut, Xt, Yaxis_, cnt, Yaxis_)
+                            End If
                         Next
                     End If
                 End If
@@ -441,16 +445,20 @@ EndXaxis:
                 If MyG.UseMinorTickY Then
                     If Yaxis > MyG.Ymin Then
                         For i = Yaxis - MyG.MinorGridY To Yaxis - MyG.MajorGridY + MyG.MinorGridY Step -MyG.MinorGridY
-                            Yaxis_ = Yt + (i - MyG.Ymin) * SCLy
-                            g.DrawLine(MyPen, Xt, Yaxis_, Y_, Yaxis_)
+                            If i >= MyG.Ymin Then
+                                Yaxis_ = Yt + (i - MyG.Ymin) * SCLy
+                                g.DrawLine(MyPen, Xt, Yaxis_, Y_, Yaxis_)
+                            End If
                         Next
                     End If
                 End If
                 If MyG.UseMinorGridY Then
                     If Yaxis > MyG.Ymin Then
                         For i = Yaxis - MyG.MinorGridY To Yaxis - MyG.MajorGridY + MyG.MinorGridY Step -MyG.MinorGridY
-                            Yaxis_ = Yt + (i - MyG.Ymin) * SCLy
-                            g.DrawLine(PenOut, Xt, Yaxis_, cnt, Yaxis_)
+                            If i >= MyG.Ymin Then
+                                Yaxis_ = Yt + (i - MyG.Ymin) * SCLy
+                                g.DrawLine(PenOut, Xt, Yaxis_, cnt, Yaxis_)
+                            End If
                         Next
                     End If
                 End If
