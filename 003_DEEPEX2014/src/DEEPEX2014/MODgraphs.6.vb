@@ -609,7 +609,7 @@ Partial Module MODgraphs
             TutP2.Y = newY2
             ' Both gradient colours are the pen colour, so the text comes out in one solid colour.
             Dim MyBrush As New System.Drawing.Drawing2D.LinearGradientBrush(TutP1, TutP2, MyPen.Color, MyPen.Color)
-            g.DrawString(MyText, MyFont, MyBrush, New RectangleF(newX1, newY1, newX2, newY2))
+            g.DrawString(MyText, MyFont, MyBrush, New PointF(newX1, newY1))
             MyBrush.Dispose()
 
         Catch
@@ -748,7 +748,7 @@ Partial Module MODgraphs
             TutP2.X = newX2
             TutP2.Y = newY2
             Dim MyBrush As New System.Drawing.Drawing2D.LinearGradientBrush(TutP1, TutP2, MyPen.Color, MyPen.Color)
-            g.DrawString(MyText, MyFont, MyBrush, New RectangleF(newX1, newY1, newX2, newY2))
+            g.DrawString(MyText, MyFont, MyBrush, New PointF(newX1, newY1))
             MyBrush.Dispose()
 
         Catch
