@@ -190,13 +190,13 @@ Partial Module MODgraphs
                 TXTYADJ = TXTX1 + LETTERS
                 TXTYADJ2 = TXTY1 + TXTY2 * 2
 
-            ElseIf cubeB >= 210 * Math.PI / 180 And cubeB < 3.6651914291880923 Then
+            ElseIf cubeB >= 210 * Math.PI / 180 And cubeB < 240 * Math.PI / 180 Then
                 TXTX1 = MidDimX - LETTERS
                 TXTY1 = MidDimY - TXTY2
                 TXTYADJ = TXTX1 + LETTERS
                 TXTYADJ2 = TXTY1 + TXTY2 * 2
 
-            ElseIf cubeB >= 3.6651914291880923 And cubeB <= 330 * Math.PI / 180 Then
+            ElseIf cubeB >= 240 * Math.PI / 180 And cubeB < 300 * Math.PI / 180 Then
                 TXTX1 = MidDimX - LETTERS / 2
                 TXTY1 = MidDimY - TXTY2
 
@@ -210,7 +210,7 @@ Partial Module MODgraphs
                 TXTYADJ = TXTX1 + LETTERS
                 TXTYADJ2 = TXTY1 + TXTY2 * 2
 
-            ElseIf cubeB > 330 * Math.PI / 180 And cubeB <= 360 * Math.PI / 180 Then
+            ElseIf cubeB >= 330 * Math.PI / 180 And cubeB <= 360 * Math.PI / 180 Then
                 TXTX1 = MidDimX
                 TXTY1 = MidDimY - TXTY2 / 2
 
