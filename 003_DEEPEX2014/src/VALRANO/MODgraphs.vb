@@ -228,7 +228,7 @@ Partial Module MODgraphs
             ' Both gradient ends use MyColor, so the brush paints one solid colour. The two points
             ' only have to differ.
             Dim MyBrush As New LinearGradientBrush(PTitle, PTitle1, MyColor, MyColor)
-            g.DrawString(MyText, MyFont, MyBrush, New RectangleF(TXTX1, TXTY1, TXTYADJ, TXTYADJ2))
+            g.DrawString(MyText, MyFont, MyBrush, New PointF(TXTX1, TXTY1))
 
 
             MyPen1.Width = 1
@@ -385,7 +385,7 @@ Partial Module MODgraphs
             Dim MyBrush As New LinearGradientBrush(PTitle, PTitle1, MyPen.Color, MyPen.Color)
 
 
-            g.DrawString(MyText, MyFont, MyBrush, New RectangleF(TXTX1, TXTY1, TXTYADJ, TXTYADJ2))
+            g.DrawString(MyText, MyFont, MyBrush, New PointF(TXTX1, TXTY1))
         Catch
 
         End Try
@@ -531,7 +531,7 @@ Partial Module MODgraphs
             PTitle1.Y = TXTYADJ2
             Dim MyBrush As New LinearGradientBrush(PTitle, PTitle1, MyPen.Color, MyPen.Color)
 
-            g.DrawString(MyText, MyFont, MyBrush, New RectangleF(TXTX1, TXTY1, TXTYADJ, TXTYADJ2))
+            g.DrawString(MyText, MyFont, MyBrush, New PointF(TXTX1, TXTY1))
 
         Catch
 
@@ -679,7 +679,7 @@ Partial Module MODgraphs
             Dim MyBrush As New LinearGradientBrush(PTitle, PTitle1, MyPen.Color, MyPen.Color)
 
 
-            g.DrawString(MyText, MyFont, MyBrush, New RectangleF(TXTX1, TXTY1, TXTYADJ, TXTYADJ2))
+            g.DrawString(MyText, MyFont, MyBrush, New PointF(TXTX1, TXTY1))
         Catch
 
         End Try
