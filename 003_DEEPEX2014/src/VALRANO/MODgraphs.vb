@@ -229,10 +229,12 @@ Partial Module MODgraphs
             ' only have to differ.
             Dim MyBrush As New LinearGradientBrush(PTitle, PTitle1, MyColor, MyColor)
             g.DrawString(MyText, MyFont, MyBrush, New PointF(TXTX1, TXTY1))
+            MyBrush.Dispose()
 
 
             MyPen1.Width = 1
             MyPen1.Color = Color.Black
+            MyPen1.Dispose()
         Catch
 
         End Try
@@ -386,6 +388,7 @@ Partial Module MODgraphs
 
 
             g.DrawString(MyText, MyFont, MyBrush, New PointF(TXTX1, TXTY1))
+            MyBrush.Dispose()
         Catch
 
         End Try
@@ -532,6 +535,7 @@ Partial Module MODgraphs
             Dim MyBrush As New LinearGradientBrush(PTitle, PTitle1, MyPen.Color, MyPen.Color)
 
             g.DrawString(MyText, MyFont, MyBrush, New PointF(TXTX1, TXTY1))
+            MyBrush.Dispose()
 
         Catch
 
@@ -680,6 +684,7 @@ Partial Module MODgraphs
 
 
             g.DrawString(MyText, MyFont, MyBrush, New PointF(TXTX1, TXTY1))
+            MyBrush.Dispose()
         Catch
 
         End Try
@@ -899,6 +904,7 @@ Partial Module MODgraphs
         Catch ex As Exception
 
         End Try
+        MyPen.Dispose()
 
     End Sub
 
