@@ -583,8 +583,7 @@ Partial Module MOD_DrawDeepEX2D
                 ' Both colours are MyPen.Color, so the brush paints a solid colour. The two points
                 ' must differ, or construction fails and the empty Catch drops the label.
                 LG2 = New LinearGradientBrush(Ploc2s, Ploc2f, MyPen.Color, MyPen.Color)
-                ' Yt2 serves as the rectangle height, which is twice the font size.
-                Target.Graphics.DrawString(MyText, myfont, LG2, New RectangleF(CSng(xT1), CSng(Yt1), CSng(xT2), CSng(Yt2)))
+                Target.Graphics.DrawString(MyText, myfont, LG2, New PointF(CSng(xT1), CSng(Yt1)))
 
             Catch ex2 As Exception
             End Try

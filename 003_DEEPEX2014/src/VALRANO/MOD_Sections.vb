@@ -708,7 +708,7 @@ Public Module MOD_Sections
 
                 ' Both gradient ends use MyColor, so the text comes out in a single colour.
                 Dim MyBrush As New System.Drawing.Drawing2D.LinearGradientBrush(Pstart, pEnd, MyColor, MyColor)
-                g.DrawString(MyText, MyFont, MyBrush, New RectangleF(x_LRT, y_LRT, x_RBT, y_RBT))
+                g.DrawString(MyText, MyFont, MyBrush, New PointF(x_LRT, y_LRT))
 
                 Pen1.Width = 1
                 Pen1.Color = Color.Black
