@@ -584,9 +584,11 @@ Partial Module MOD_DrawDeepEX2D
                 ' must differ, or construction fails and the empty Catch drops the label.
                 LG2 = New LinearGradientBrush(Ploc2s, Ploc2f, MyPen.Color, MyPen.Color)
                 Target.Graphics.DrawString(MyText, myfont, LG2, New PointF(CSng(xT1), CSng(Yt1)))
+                LG2.Dispose()
 
             Catch ex2 As Exception
             End Try
+            myfont.Dispose()
 
         End Sub
 

@@ -709,6 +709,7 @@ Public Module MOD_Sections
                 ' Both gradient ends use MyColor, so the text comes out in a single colour.
                 Dim MyBrush As New System.Drawing.Drawing2D.LinearGradientBrush(Pstart, pEnd, MyColor, MyColor)
                 g.DrawString(MyText, MyFont, MyBrush, New PointF(x_LRT, y_LRT))
+                MyBrush.Dispose()
 
                 Pen1.Width = 1
                 Pen1.Color = Color.Black
@@ -717,6 +718,7 @@ Public Module MOD_Sections
             Catch
 
             End Try
+            Pen1.Dispose()
 
 
         End Sub
