@@ -208,13 +208,13 @@ Partial Module MODgraphs
                     ' both.
                     For Ysub = Ygrid - MyG.MinorGridY To Ygrid - MyG.MajorGridY + MyG.MinorGridY Step -MyG.MinorGridY
                         iy = CInt(Yo1 + (MyG.Ymax - Ysub) * ScalY)
-                        g.DrawLine(MyPen, Xo1, iy, ixs, iy)
+                        If Ysub >= MyG.Ymin Then g.DrawLine(MyPen, Xo1, iy, ixs, iy)
                     Next
                 End If
                 If MyG.UseMinorGridY = True And Ygrid > MyG.Ymin Then
                     For Ysub = Ygrid - MyG.MinorGridY To Ygrid - MyG.MajorGridY + MyG.MinorGridY Step -MyG.MinorGridY
                         iy = CInt(Yo1 + (MyG.Ymax - Ysub) * ScalY)
-                        g.DrawLine(MinorPen, Xo1, iy, Xmax1, iy)
+                        If Ysub >= MyG.Ymin Then g.DrawLine(MinorPen, Xo1, iy, Xmax1, iy)
                     Next
                 End If
             Next
@@ -267,14 +267,14 @@ Partial Module MODgraphs
                 If MyG.UseMinorTickY = True And Ygrid > MyG.Ymin Then
                     For Ysub = Ygrid - MyG.MinorGridY To Ygrid - MyG.MajorGridY + MyG.MinorGridY Step -MyG.MinorGridY
                         iy = CInt(Yo1 + (Ysub - MyG.Ymin) * ScalY)
-                        g.DrawLine(MyPen, Xo1, iy, ixs, iy)
+                        If Ysub >= MyG.Ymin Then g.DrawLine(MyPen, Xo1, iy, ixs, iy)
                     Next
                 End If
                 'minor grid
                 If MyG.UseMinorGridY = True And Ygrid > MyG.Ymin Then
                     For Ysub = Ygrid - MyG.MinorGridY To Ygrid - MyG.MajorGridY + MyG.MinorGridY Step -MyG.MinorGridY
                         iy = CInt(Yo1 + (Ysub - MyG.Ymin) * ScalY)
-                        g.DrawLine(MinorPen, Xo1, iy, Xmax1, iy)
+                        If Ysub >= MyG.Ymin Then g.DrawLine(MinorPen, Xo1, iy, Xmax1, iy)
                     Next
                 End If
             Next
