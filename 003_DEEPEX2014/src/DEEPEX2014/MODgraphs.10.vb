@@ -620,7 +620,10 @@ Partial Module MODgraphs
                 Catch g_ex As Exception
                     MyString = g_ex.ToString
                 End Try
+                Myline.Dispose()
         End Select
+        MyPen.Dispose()
+        MyBrush.Dispose()
     End Sub
 
     ''' <summary>
