@@ -116,6 +116,8 @@ Partial Module MODgraphs
 
         End If
 
+        SB.Dispose()
+
     End Sub
 
 
@@ -241,6 +243,8 @@ Partial Module MODgraphs
             If ShowVAL = True Then g.DrawString(VAL, MyF, SB, CType(X1i + 3, Single), CType(Y1i - 12, Single))
 
         End If
+
+        SB.Dispose()
 
     End Sub
 
