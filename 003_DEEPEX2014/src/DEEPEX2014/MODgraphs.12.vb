@@ -339,6 +339,8 @@ Partial Module MODgraphs
             End If
             MyG.ScaleY = ScaleY
         End If
+        ' Right end of the horizontal Y grid lines, also when ReverseX skips the X axis.
+        XX2 = Xo + (Math.Abs(MyG.Xmax - MyG.Xmin)) * ScaleX
         'asse X
         If MyG.ReverseX = False Then
             ' The X axis, its ticks and its vertical grid lines are drawn only when ReverseX is
