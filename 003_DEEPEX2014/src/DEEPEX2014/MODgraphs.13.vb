@@ -60,6 +60,7 @@ Partial Module MODgraphs
             ' About 3 px per character is taken off to centre the title under the axis. It goes
             ' below the axis normally, and above it when ReverseY puts the plot below Yo.
             If (MyG.ReverseY = False) Then target.DrawString(MyG.Xtitle, myfont, mybrush, (pos + Xf) / 2 - (MyG.Xtitle.Length) * 3, pose + 20) Else target.DrawString(MyG.Xtitle, myfont, mybrush, (pos + Xf) / 2 - (MyG.Xtitle.Length) * 3, pose - 40)
+            myfont.Dispose()
             myfont = New Font("Arial", 10.0!, FontStyle.Regular)
             X = MyG.Xmin
             XT1 = CInt(Xo)
@@ -113,6 +114,7 @@ Partial Module MODgraphs
             ' The vertical line at the Xmax position uses the axis pen and closes the right side
             ' of the frame.
             If MyG.UseMajorGridY Then target.DrawLine(Xpen, Xm, pose, Xm, Ym)
+            myfont.Dispose()
             myfont = New Font("Arial", 12.0!, FontStyle.Bold)
             ' A title with units in brackets is broken before the "(" so the units go on a second
             ' line; "Depth (m)" prints "Depth " over "(m)". A "(" at index 0, or no "(", leaves
@@ -128,6 +130,7 @@ Partial Module MODgraphs
             target.DrawString(LbText, myfont, mybrush, pos - 55, (pose + Ym) / 2.0)
             Y = MyG.Ymax
             Ys1 = Yo
+            myfont.Dispose()
             myfont = New Font("Arial", 10.0!, FontStyle.Regular)
             Xf = CInt(Xo + MyG.TickSizeY)
             Xm = CInt(Xo + MyG.TickSizeYmin)
@@ -171,6 +174,7 @@ Partial Module MODgraphs
             target.DrawLine(Xpen, pos, pose, Xf, Ym)
             Xm = CInt(Xo + (MyG.Xmax - MyG.Xmin) * Xscale1)
             If MyG.UseMajorGridY Then target.DrawLine(Xpen, Xm, pose, Xm, Ym)
+            myfont.Dispose()
             myfont = New Font("Arial", 12.0!, FontStyle.Bold)
             Lc = MyG.Ytitle.IndexOf("(")
             If (Lc > 0) Then
@@ -183,6 +187,7 @@ Partial Module MODgraphs
             target.DrawString(LbText, myfont, mybrush, pos - 55, (pose + Ym) / 2.0)
             Y = MyG.Ymax
             Ys1 = Yo
+            myfont.Dispose()
             myfont = New Font("Arial", 10.0!, FontStyle.Regular)
             Xf = CInt(Xo + MyG.TickSizeY)
             Xm = CInt(Xo + MyG.TickSizeYmin)
@@ -213,6 +218,8 @@ Partial Module MODgraphs
                 End If
             Next Y
         End If
+        myfont.Dispose()
+        mybrush.Dispose()
 
     End Sub
     ''' <summary>
@@ -386,6 +393,8 @@ Partial Module MODgraphs
             End If
         Catch ex As Exception
         End Try
+        myfont.Dispose()
+        mybrush.Dispose()
     End Sub
     Sub PrintMarkAtXY(ByRef target As PrintPageEventArgs, ByVal Xo As Integer, ByVal Yo As Integer, ByRef MyD1 As DataSeriesSettings, ByRef MyG As GraphSetting, ByVal Xval As Double, ByVal Yval As Double, ByRef MyWidth As Integer, ByRef MyHeight As Integer)
         Dim g As Graphics = target.Graphics
