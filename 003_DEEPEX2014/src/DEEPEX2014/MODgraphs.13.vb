@@ -446,6 +446,7 @@ Partial Module MODgraphs
                 End If
                 If (MyD1.MarkStyle > 0) Then
                     DrawMark(g, X0tri, Y0tri, MyD1)
+                    MarkerStyle = 0
                 End If
                 If (MyD1.ShowXvalues = True And MyD1.ShowYvalues = True) Then
                     X0tri = CInt(Xo + (Xval - Xs) * pos * Xscale1)
