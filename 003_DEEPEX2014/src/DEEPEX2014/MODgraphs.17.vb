@@ -11,7 +11,7 @@ Partial Module MODgraphs
     Sub Draw_NewSingleArrayGraph(ByRef g As Graphics, ByRef VAL() As Double, ByRef Yval() As Double, ByRef DIV As Double, ByRef MyG As GraphSetting, ByRef MyDS As DataSeriesSettings, ByRef SCLDraw As Double, ByVal Xplot As Double, ByVal Xo As Double, ByVal Yo As Double, ByRef Show_MinMaxB As Boolean, ByRef UnitS As String, ByRef Type As Integer, ByRef MyFillBrush As Brush, ByRef TurnValuesToPositive As Boolean, ByRef MyGS As GraphSetting, ByRef iRound As Integer, ByRef MyFont As System.Drawing.Font)
 
         Dim i, j, k As Integer
-        Dim Mypen As New System.Drawing.Pen(Drawing.Color.Black)
+        Dim Mypen As System.Drawing.Pen
         ' Mypen refers to the series pen object itself, so the width change below also widens
         ' MyDS.MyPen for every later use of that series.
         Mypen = MyDS.MyPen
@@ -108,12 +108,14 @@ Partial Module MODgraphs
                         i = 0
                         yn = CInt(Yo + (MyG.Ymax - Yval(i)) * ScaleY)
                         xn = xZero
+                        g.DrawLine(PPLine, x, y, xn, yn)
                         g.DrawPath(MyDS.MyPen, PP)
                     Case 1
 
                         ' PPf becomes the same object as PP, so the closing lines are appended to
                         ' PP too. This style draws only the fill and the baseline, not the
                         ' outline.
+                        PPf.Dispose()
                         PPf = PP
                         i = Ar
                         yn = CInt(Yo + (MyG.Ymax - Yval(i)) * ScaleY)
@@ -283,6 +285,12 @@ Partial Module MODgraphs
         End If
 
 
+        myTextBrush.Dispose()
+        myTextBrushTicks.Dispose()
+        PPLine.Dispose()
+        PP.Dispose()
+        PPf.Dispose()
+        pp_pie.Dispose()
     End Sub
 
     ''' <summary>
@@ -292,7 +300,7 @@ Partial Module MODgraphs
     Sub Draw_NewSinglePointGraph(ByRef g As Graphics, ByVal MyN As Integer, ByRef VAL(,) As Double, ByRef Yval() As Double, ByRef DIV As Double, ByRef MyG As GraphSetting, ByRef MyDS As DataSeriesSettings, ByRef SCLDraw As Double, ByRef Xplot As Double, ByVal Xo As Double, ByVal Yo As Double, ByRef Show_MinMaxB As Boolean, ByRef UnitS As String, ByRef Type As Integer, ByRef MyFillBrush As Brush, ByRef TurnValuesToPositive As Boolean, ByRef MyGS As GraphSetting, ByRef iRound As Integer, ByRef VALminR(,) As Double, ByRef VALmaxR(,) As Double, ByRef MyFont As System.Drawing.Font)
 
         Dim i, j, k As Integer
-        Dim Mypen As New System.Drawing.Pen(Drawing.Color.Black)
+        Dim Mypen As System.Drawing.Pen
         Mypen = MyDS.MyPen
         Dim x As Integer, y As Integer, xn As Integer, yn As Integer, xZero As Integer
         Dim myTextBrush As New System.Drawing.SolidBrush(Drawing.Color.Black)
@@ -373,6 +381,7 @@ Partial Module MODgraphs
                         g.DrawLine(PPLine, x, y, xn, yn)
                         g.DrawPath(MyDS.MyPen, PP)
                     Case 1
+                        PPf.Dispose()
                         PPf = PP
                         i = Ar
                         yn = CInt(Yo + (MyG.Ymax - Yval(i)) * ScaleY)
@@ -442,6 +451,7 @@ Partial Module MODgraphs
                             g.FillPath(SB, pp_pie)
 
                         Next i
+                        SB.Dispose()
                 End Select
 
                 If MyDS.ShowArrows Then
@@ -560,6 +570,12 @@ Partial Module MODgraphs
         End If
 
 
+        myTextBrush.Dispose()
+        myTextBrushTicks.Dispose()
+        PPLine.Dispose()
+        PP.Dispose()
+        PPf.Dispose()
+        pp_pie.Dispose()
     End Sub
 End Module
 End Namespace
