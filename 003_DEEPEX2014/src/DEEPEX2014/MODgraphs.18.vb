@@ -223,6 +223,7 @@ Partial Module MODgraphs
 
                             g.FillPath(MyBrush, GpB)
                         Next i
+                        MyBrush.Dispose()
                     Case Else
                 End Select
 
@@ -330,6 +331,14 @@ Partial Module MODgraphs
             End Try
         End If
 
+        MyPen.Dispose()
+        ThinPen.Dispose()
+        MyBrushText.Dispose()
+        MyBrushTextR.Dispose()
+        GpA.Dispose()
+        GpATop.Dispose()
+        GpB.Dispose()
+
     End Sub
 
     ''' <summary>
@@ -339,7 +348,7 @@ Partial Module MODgraphs
     ''' </summary>
     Public Sub Draw_NewSinglePointGraph(ByRef g As System.Drawing.Graphics, ByVal MyN As Integer, ByRef VAL(,) As Double, ByRef Yval() As Double, ByRef DIV As Double, ByRef MyG As GraphSetting, ByRef MyDS As DataSeriesSettings, ByRef SCLDraw As Double, ByRef Xplot As Double, ByVal Xo As Double, ByVal Yo As Double, ByRef Show_MinMaxB As Boolean, ByRef UnitS As String, ByRef Type As Integer, ByRef MyFillBrush As System.Drawing.Brush, ByRef TurnValuesToPositive As Boolean, ByRef MyGS As GraphSetting, ByRef iRound As Integer, ByRef VALminR(,) As Double, ByRef VALmaxR(,) As Double, ByRef MyFont As System.Drawing.Font, ByRef ShowOnlyNegativePositiveChangesB As Boolean)
         Dim i As Integer, Iupperbound As Integer, ii As Integer
-        Dim MyPen As New System.Drawing.Pen(System.Drawing.Color.Black)
+        Dim MyPen As System.Drawing.Pen
         MyPen = MyDS.MyPen
         Dim x1 As Integer, X2 As Integer, y2 As Integer, y1 As Integer, Xm As Integer, Ym As Integer
 
@@ -449,6 +458,7 @@ Partial Module MODgraphs
 
                         ' This assigns the same path object, so the closing edges are appended to
                         ' GpA itself. Only the baseline is stroked afterwards, not the profile.
+                        GpATop.Dispose()
                         GpATop = GpA
                         i = Iupperbound
                         y2 = Yo + (MyG.Ymax - Yval(i)) * ScaleY
@@ -544,6 +554,7 @@ Partial Module MODgraphs
 
                             g.FillPath(MyBrush, GpB)
                         Next i
+                        MyBrush.Dispose()
                     Case Else
                 End Select
 
@@ -580,7 +591,7 @@ Partial Module MODgraphs
                 If MyDS.MarkStyle > 0 Then
 
                     For i = 0 To Iupperbound
-                        x1 = Xm - (VAL(i, MyN) / DIV * SCLDraw)
+                        x1 = Xm + (VAL(i, MyN) / DIV * SCLDraw)
                         y1 = Yo + (MyG.Ymax - Yval(i)) * ScaleY
                         DrawMarkGR(g, MyDS.MarkSize, MyDS.MarkSize, X1, Y1, MyDS)
                     Next i
@@ -672,6 +683,13 @@ Partial Module MODgraphs
 
             End Try
         End If
+
+        ThinPen.Dispose()
+        MyBrushText.Dispose()
+        MyBrushTextR.Dispose()
+        GpA.Dispose()
+        GpATop.Dispose()
+        GpB.Dispose()
 
     End Sub
 #End Region
