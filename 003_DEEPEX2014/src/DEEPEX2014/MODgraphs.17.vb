@@ -248,7 +248,7 @@ Partial Module MODgraphs
                             Else
                                 yn = CInt(Yo + (MyG.Ymax - Yval(i)) * ScaleY)
                                 xn = CInt(xZero + VAL(i) / DIV * SCLDraw)
-                                If Not (VAL(i) = 0) And Not i = iMAXY And Not i = iMINY Then
+                                If Not (VAL(i) = 0) And Not (i = iMAXY And VAL(i) > 0) And Not (i = iMINY And VAL(i) < 0) Then
                                     MT_S = Math.Round(VAL(i) / DIV, iRound) & " " & NLT_S
 
                                     If TurnValuesToPositive Then MT_S = CDbl(Abs(Math.Round(VAL(i) / DIV, iRound))) & " " & NLT_S
@@ -264,7 +264,7 @@ Partial Module MODgraphs
 
                                 yn = CInt(Yo + (MyG.Ymax - Yval(j)) * ScaleY)
                                 xn = CInt(xZero + VAL(j) / DIV * SCLDraw + 3)
-                                If Not (VAL(j) = 0) And Not j = iMAXY And Not j = iMINY Then
+                                If Not (VAL(j) = 0) And Not (j = iMAXY And VAL(j) > 0) And Not (j = iMINY And VAL(j) < 0) Then
                                     MT_S = Math.Round(VAL(j) / DIV, iRound) & " " & NLT_S
 
                                     If TurnValuesToPositive Then MT_S = CDbl(Abs(Math.Round(VAL(j) / DIV, iRound))) & " " & NLT_S
@@ -536,7 +536,7 @@ Partial Module MODgraphs
 
                                 yn = CInt(Yo + (MyG.Ymax - Yval(i)) * ScaleY)
                                 xn = CInt(xZero + VAL(i, MyN) / DIV * SCLDraw)
-                                If Not (VAL(i, MyN) = 0) And Not i = iMAXY And Not i = iMINY Then
+                                If Not (VAL(i, MyN) = 0) And Not (i = iMAXY And VAL(i, MyN) > 0) And Not (i = iMINY And VAL(i, MyN) < 0) Then
                                     MT_S = Math.Round(VAL(i, MyN) / DIV, iRound) & " " & NLT_S
 
                                     If TurnValuesToPositive Then MT_S = CDbl(Abs(Math.Round(VAL(i, MyN) / DIV, iRound))) & " " & NLT_S
@@ -548,7 +548,7 @@ Partial Module MODgraphs
 
                                 yn = CInt(Yo + (MyG.Ymax - Yval(j)) * ScaleY)
                                 xn = CInt(xZero + VAL(j, MyN) / DIV * SCLDraw + 3)
-                                If Not (VAL(j, MyN) = 0) And Not j = iMAXY And Not j = iMINY Then
+                                If Not (VAL(j, MyN) = 0) And Not (j = iMAXY And VAL(j, MyN) > 0) And Not (j = iMINY And VAL(j, MyN) < 0) Then
                                     MT_S = Math.Round(VAL(j, MyN) / DIV, iRound) & " " & NLT_S
 
                                     If TurnValuesToPositive Then MT_S = CDbl(Abs(Math.Round(VAL(j, MyN) / DIV, iRound))) & " " & NLT_S
