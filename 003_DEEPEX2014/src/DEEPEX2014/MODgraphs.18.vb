@@ -302,7 +302,7 @@ Partial Module MODgraphs
                         x1 = Xm + (VAL(i, MyN) / DIV * SCLDraw)
                         ' Zero values and the extremes are skipped; positive text starts 5 px
                         ' right of the point, negative text ends 5 px left of it.
-                        If VAL(i, MyN) <> 0 And i <> iMAX And i <> iMIN Then
+                        If VAL(i, MyN) <> 0 And Not (i = iMAX And VAL(i, MyN) > 0) And Not (i = iMIN And VAL(i, MyN) < 0) Then
                             Str1 = Math.Round(VAL(i, MyN) / DIV, iRound) & " " & SRU
                             If TurnValuesToPositive Then
                                 Str1 = Math.Abs(Math.Round(VAL(i, MyN) / DIV, iRound)) & " " & SRU
@@ -315,7 +315,7 @@ Partial Module MODgraphs
                         y1 = Yo + (MyG.Ymax - Yval(ii)) * ScaleY
                         x1 = Xm + (VAL(ii, MyN) / DIV * SCLDraw) + 3
 
-                        If VAL(ii, MyN) <> 0 And ii <> iMAX And ii <> iMIN Then
+                        If VAL(ii, MyN) <> 0 And Not (ii = iMAX And VAL(ii, MyN) > 0) And Not (ii = iMIN And VAL(ii, MyN) < 0) Then
                             Str1 = Math.Round(VAL(ii, MyN) / DIV, iRound) & " " & SRU
                             If TurnValuesToPositive Then
                                 Str1 = Math.Abs(Math.Round(VAL(ii, MyN) / DIV, iRound)) & " " & SRU
@@ -655,7 +655,7 @@ Partial Module MODgraphs
                         ' positive value sets dXX to -10, which puts the text 5 px right of the
                         ' point, while a negative value's text ends 5 px left of it. The upper
                         ' point's label sits above the point and the lower one's below.
-                        If VAL(i, MyN) <> 0 And i <> iMAX And i <> iMIN Then
+                        If VAL(i, MyN) <> 0 And Not (i = iMAX And VAL(i, MyN) > 0) And Not (i = iMIN And VAL(i, MyN) < 0) Then
                             Str1 = Math.Round(VAL(i, MyN) / DIV, iRound) & " " & SRU
                             If TurnValuesToPositive Then
                                 Str1 = Math.Abs(Math.Round(VAL(i, MyN) / DIV, iRound)) & " " & SRU
@@ -668,7 +668,7 @@ Partial Module MODgraphs
                         y1 = Yo + (MyG.Ymax - Yval(ii)) * ScaleY
                         x1 = Xm + (VAL(ii, MyN) / DIV * SCLDraw) + 3
 
-                        If VAL(ii, MyN) <> 0 And ii <> iMAX And ii <> iMIN Then
+                        If VAL(ii, MyN) <> 0 And Not (ii = iMAX And VAL(ii, MyN) > 0) And Not (ii = iMIN And VAL(ii, MyN) < 0) Then
                             Str1 = Math.Round(VAL(ii, MyN) / DIV, iRound) & " " & SRU
                             If TurnValuesToPositive Then
                                 Str1 = Math.Abs(Math.Round(VAL(ii, MyN) / DIV, iRound)) & " " & SRU
