@@ -256,7 +256,7 @@ Partial Module MODgraphs
                 If MyDS.MarkStyle > 0 Then
 
                     For i = 0 To Iupperbound
-                        x1 = Xm - (VAL(i, MyN) / DIV * SCLDraw)
+                        x1 = Xm + (VAL(i, MyN) / DIV * SCLDraw)
                         y1 = Yo + (MyG.Ymax - Yval(i)) * ScaleY
                         DrawMarkGR(g, MyDS.MarkSize, MyDS.MarkSize, X1, Y1, MyDS)
                     Next i
