@@ -446,11 +446,13 @@ Partial Module MODgraphs
         Next
 
         If ShowTitle Then 'title
+            f.Dispose()
             f = New Font("Times New Roman", 12, FontStyle.Underline)
             TitleS = Title
             g.DrawString(TitleS, f, MyBrush, CSng(CellBegsaveX), CSng(CellBeg))
             CellBeg = CellBeg + 25
         End If
+        f.Dispose()
         f = New Font("Times New Roman", FontSize, FontStyle.Regular)
         CellBeginCol = CellBegsaveX
         nc = CInt(CellBegsaveX)
@@ -489,6 +491,9 @@ Partial Module MODgraphs
             End If
             nc = nc + CellWidthS(piIndex)
         Next
+        f.Dispose()
+        TablePen.Dispose()
+        MyBrush.Dispose()
         ' Always the full grid height (nRows + 1) * FontSize * 2, even when only a row range was
         ' printed. For example, FontSize 10 with rows 0 to 4 gives 100.
         Return CInt(CellHeigth + FontSize * 2 * nRows) 'return diff
@@ -600,6 +605,10 @@ Partial Module MODgraphs
             End If
             nc = nc + CellWidthS(piIndex)
         Next
+        tFont.Dispose()
+        TablePen.Dispose()
+        MyBrush.Dispose()
+        MyBrush2.Dispose()
         ' Returns the absolute y of the bottom of the last row drawn, with MyYo and the title
         ' included. DrawTable and DrawTableP return a grid height measured below the title
         ' instead.
