@@ -690,6 +690,7 @@ Partial Module MODgraphs
         MyStringFormat.LineAlignment = StringAlignment.Center
 
         g.DrawString(temps, MyFont, Brushes.Black, MyRectangleF, MyStringFormat)
+        MyStringFormat.Dispose()
         Dim myrect As New Rectangle()
         myrect.X = x
         myrect.Width = Width
