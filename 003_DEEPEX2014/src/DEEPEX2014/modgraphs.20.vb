@@ -199,10 +199,10 @@ Partial Module MODgraphs
                 If MyDS.ShowArrows = True Then
                     ' MyFontSize is reused as the pixel length of the depth span, and MyStep
                     ' becomes the number of points per arrow, so arrows fall roughly every 30
-                    ' pixels. Example: a span of 10 with ScaleX 30 gives 300 pixels and 10 arrows,
+                    ' pixels. Example: a span of 10 with ScaleY 30 gives 300 pixels and 10 arrows,
                     ' and 50 points then give a step of 5.
-                    MyFontSize = Abs((Yval(0) - Yval(MyMaxN)) * ScaleX)
-                    Dim MyStep As Integer = CInt(MyFontSize / 30)
+                    MyFontSize = Abs((Yval(0) - Yval(MyMaxN)) * ScaleY)
+                    Dim MyStep As Integer = Max(CInt(MyFontSize / 30), 1)
                     MyStep = CInt(MyMaxN / MyStep)
                     ' The clamp keeps the Step loops from stepping by zero when there are fewer
                     ' points than arrow slots.
@@ -214,8 +214,8 @@ Partial Module MODgraphs
                         ' last point. Outward arrows run from the axis to the curve and are
                         ' stepped down from the first point.
                         For I = MyMaxN To 0 Step -MyStep
-                            ' Points whose scaled value is 12 or less get no arrow.
-                            If Abs(VAL(I, MyN) * SCLDraw) > 12 Then
+                            ' Points whose plotted offset is 12 or less get no arrow.
+                            If Abs(VAL(I, MyN) / DIV * SCLDraw) > 12 Then
                                 y1 = Yo + (MyG.Ymax - Yval(I)) * ScaleY
                                 x1 = Xc + VAL(I, MyN) / DIV * SCLDraw
                                 Draw_Arrow_FromToGR(g, 10, 10, x1, y1, Xc, y1, "", False, MyDS.MyPen.Color, MyFont)
@@ -223,7 +223,7 @@ Partial Module MODgraphs
                         Next
                     Else
                         For I = 0 To MyMaxN Step MyStep
-                            If Abs(VAL(I, MyN) * SCLDraw) > 12 Then
+                            If Abs(VAL(I, MyN) / DIV * SCLDraw) > 12 Then
                                 y1 = Yo + (MyG.Ymax - Yval(I)) * ScaleY
                                 x1 = Xc + VAL(I, MyN) / DIV * SCLDraw
                                 Draw_Arrow_FromToGR(g, 10, 10, Xc, y1, x1, y1, "", False, MyDS.MyPen.Color, MyFont)
