@@ -234,7 +234,7 @@ Partial Module MODgraphs
                 'END DO ARROWS
                 If MyDS.MarkStyle > 0 Then
                     For I = 0 To MyMaxN
-                        x0 = Xc - VAL(I, MyN) / DIV * SCLDraw
+                        x0 = Xc + VAL(I, MyN) / DIV * SCLDraw
                         y0 = Yo + (MyG.Ymax - Yval(I)) * ScaleY
                         DrawMarkGR(g, MyDS.MarkSize, MyDS.MarkSize, x0, y0, MyDS)
                     Next
