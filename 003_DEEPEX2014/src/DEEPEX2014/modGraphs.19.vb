@@ -266,7 +266,7 @@ Partial Module MODgraphs
                             If VAL1(i, MyN) <> VAL1(ii2, MyN) Then
                                 Y2 = Yo + (MyG.Ymax - Yval(i)) * ScaleY
                                 X2 = XP1 + VAL1(i, MyN) / DIV * SCLDraw
-                                If VAL1(i, MyN) <> 0 And i <> MaxP And i <> MinP Then
+                                If VAL1(i, MyN) <> 0 And Not (i = MaxP And VAL1(i, MyN) > 0) And Not (i = MinP And VAL1(i, MyN) < 0) Then
                                     S2 = CStr(Math.Round(VAL1(i, MyN) / DIV, iRound)) & " " & S1
                                     If TurnValuesToPositive Then S2 = CStr(Math.Abs(Math.Round(VAL1(i, MyN) / DIV, iRound))) & " " & S1
                                     Y = g.MeasureString(S2, MyFont).Width
@@ -277,7 +277,7 @@ Partial Module MODgraphs
                                 End If
                                 Y2 = Yo + (MyG.Ymax - Yval(ii2)) * ScaleY
                                 X2 = XP1 + VAL1(ii2, MyN) / DIV * SCLDraw + 3
-                                If VAL1(ii2, MyN) <> 0 And ii2 <> MaxP And ii2 <> MinP Then
+                                If VAL1(ii2, MyN) <> 0 And Not (ii2 = MaxP And VAL1(ii2, MyN) > 0) And Not (ii2 = MinP And VAL1(ii2, MyN) < 0) Then
                                     S2 = CStr(Math.Round(VAL1(ii2, MyN) / DIV, iRound)) & " " & S1
                                     If TurnValuesToPositive Then S2 = CStr(Math.Abs(Math.Round(VAL1(ii2, MyN) / DIV, iRound))) & " " & S1
                                     Y = g.MeasureString(S2, MyFont).Width
@@ -563,7 +563,7 @@ Partial Module MODgraphs
                                 End If
                                 Y2 = Yo + (MyG.Ymax - Yval(i)) * ScaleY
                                 X2 = XP1 + VAL(i, MyN) / DIV * SCLDraw
-                                If VAL(i, MyN) <> 0 And i <> MaxP And i <> MinP Then
+                                If VAL(i, MyN) <> 0 And Not (i = MaxP And VAL(i, MyN) > 0) And Not (i = MinP And VAL(i, MyN) < 0) Then
                                     S2 = CStr(Math.Round(VAL(i, MyN) / DIV, iRound)) & " " & S1
                                     If TurnValuesToPositive Then S2 = CStr(Math.Abs(Math.Round(VAL(i, MyN) / DIV, iRound))) & " " & S1
                                     Y = g.MeasureString(S2, MyFont).Width
@@ -572,7 +572,7 @@ Partial Module MODgraphs
                                 End If
                                 Y2 = Yo + (MyG.Ymax - Yval(ii2)) * ScaleY
                                 X2 = XP1 + VAL(ii2, MyN) / DIV * SCLDraw + 3
-                                If VAL(ii2, MyN) <> 0 And ii2 <> MaxP And ii2 <> MinP Then
+                                If VAL(ii2, MyN) <> 0 And Not (ii2 = MaxP And VAL(ii2, MyN) > 0) And Not (ii2 = MinP And VAL(ii2, MyN) < 0) Then
                                     S2 = CStr(Math.Round(VAL(ii2, MyN) / DIV, iRound)) & " " & S1
                                     If TurnValuesToPositive Then S2 = CStr(Math.Abs(Math.Round(VAL(ii2, MyN) / DIV, iRound))) & " " & S1
                                     Y = g.MeasureString(S2, MyFont).Width
