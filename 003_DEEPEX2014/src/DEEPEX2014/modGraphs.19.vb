@@ -216,7 +216,7 @@ Partial Module MODgraphs
 
                 If MyDS.MarkStyle > 0 Then
                     For i = 0 To ii
-                        X1 = XP1 - VAL1(i, MyN) / DIV * SCLDraw
+                        X1 = XP1 + VAL1(i, MyN) / DIV * SCLDraw
                         Y1 = Yo + (MyG.Ymax - Yval(i)) * ScaleY
                         DrawMarkGR(g, MyDS.MarkSize, MyDS.MarkSize, X1, Y1, MyDS)
                     Next
@@ -521,7 +521,7 @@ Partial Module MODgraphs
 
                 If MyDS.MarkStyle > 0 Then
                     For i = 0 To ii
-                        X1 = XP1 - VAL(i, MyN) / DIV * SCLDraw
+                        X1 = XP1 + VAL(i, MyN) / DIV * SCLDraw
                         Y1 = Yo + (MyG.Ymax - Yval(i)) * ScaleY
                         If Not DoNotInclude(i, MyN) Then DrawMarkGR(g, MyDS.MarkSize, MyDS.MarkSize, X1, Y1, MyDS)
                     Next
