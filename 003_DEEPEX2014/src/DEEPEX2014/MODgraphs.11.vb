@@ -350,9 +350,9 @@ Partial Module MODgraphs
 
                 Next
 
-                ' This stops at nData - 2, so the pair (nData - 1, nData) is never tested as a
-                ' step. The last point is labelled by the block after this loop instead.
-                For nn = 0 To nData - 2
+                ' Tests the pairs (nn, nn + 1) up to nn + 1 = nData. The last point gets its own
+                ' label after this loop.
+                For nn = 0 To nData - 1
                     If Not nn = nMAX And Not nn = nMIN Then
                         ' Equal Y with different X marks a jump in value at one elevation. Both
                         ' ends of that jump are labelled, the first 14 px above the point and the
