@@ -239,7 +239,7 @@ Partial Module MODgraphs
         Dim Xvalue As String, Yvalue As String
         Dim fontNorm As New Font("Arial", 8, FontStyle.Regular)
         Dim brush1 As New SolidBrush(Drawing.Color.Black)
-        Dim Xf As Double, Yf As Double, XMAX As Double = 0, YMAX As Double = 0, XMIN As Double = 0, YMIN As Double = 0, tmp1 As Double, tmp2 As Double
+        Dim Xf As Double, Yf As Double, XMAX As Double = -1, YMAX As Double = 0, XMIN As Double = -1, YMIN As Double = 0, tmp1 As Double, tmp2 As Double
         ' CAREFUL- AS A METHOD IS CALLED FROM POINTER X
         Try
             If MyG.UseAutoScaleX Then
@@ -278,18 +278,18 @@ Partial Module MODgraphs
             For j = 0 To nData
                 ' tmp1 and tmp2 start at 0, so XMAX only moves to the index of the largest
                 ' positive X and XMIN to that of the most negative X. If no X is positive (or
-                ' negative), the index stays 0 and tmp stays 0, and the test further down then
+                ' negative), the index stays -1 and tmp stays 0, and the test further down then
                 ' skips that label.
                 If Xval(j) > tmp1 Then XMAX = j : tmp1 = Xval(j)
                 If Xval(j) < tmp2 Then XMIN = j : tmp2 = Xval(j)
             Next
-            ' nData is the last index, not a count. The pair (nData - 1, nData) is not checked for
+            ' nData is the last index, not a count. Pairs up to (nData - 1, nData) are checked for
             ' a horizontal run, and the final point is labelled after this loop.
             For j = 0 To nData - 1
                 If j <> XMAX And j <> XMIN Then  'not min or max
                     ' On a horizontal run (same Y, different X) both ends get their X value: the
                     ' first 14 px above its point, the second 3 px below.
-                    If j < nData - 1 And Yval(j) = Yval(j + 1) And Xval(j) <> Xval(j + 1) Then 'horizontal case
+                    If Yval(j) = Yval(j + 1) And Xval(j) <> Xval(j + 1) Then 'horizontal case
                         Xvalue = Math.Round(Xval(j), RoundDD)
                         ' Non-positive values are shifted left by about 6 px per character so the
                         ' text ends near the point. Positive ones start 10 px to its right.
