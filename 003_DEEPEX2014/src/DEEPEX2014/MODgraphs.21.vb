@@ -213,15 +213,14 @@ Partial Module MODgraphs
 
             'using the text height of the axis to determine the extent of the tick mark---------------------------------
             If MyG.ReverseY = True Then
-                ' Y2 is the end of a major X tick and YSmalltick the end of a minor one. With
-                ' ReverseY the minor tick is half the major length; otherwise it uses
-                ' TickSizeXmin.
+                ' Y2 is the end of a major X tick and YSmalltick the end of a minor one, which
+                ' is TickSizeXmin long in every case.
                 If MyG.XAxisLocationBottom = True Then
                     Y2 = YM - MyG.TickSizeX
-                    YSmalltick = CInt(YM - (MyG.TickSizeX / 2))
+                    YSmalltick = YM - MyG.TickSizeXmin
                 Else
                     Y2 = Yo + MyG.TickSizeX
-                    YSmalltick = CInt(Yo + (MyG.TickSizeX / 2))
+                    YSmalltick = Yo + MyG.TickSizeXmin
                 End If
             Else
                 Y2 = Yo - MyG.TickSizeX
@@ -348,10 +347,10 @@ Partial Module MODgraphs
             If MyG.ReverseY = True Then
                 If MyG.XAxisLocationBottom = True Then
                     Y2 = YM - MyG.TickSizeX
-                    YSmalltick = CInt(YM - (MyG.TickSizeX / 2))
+                    YSmalltick = YM - MyG.TickSizeXmin
                 Else
                     Y2 = Yo + MyG.TickSizeX
-                    YSmalltick = CInt(Yo + (MyG.TickSizeX / 2))
+                    YSmalltick = Yo + MyG.TickSizeXmin
                 End If
             Else
                 Y2 = Yo - MyG.TickSizeX
