@@ -501,7 +501,7 @@ Partial Module MODgraphs
                     For s = t - MyG.MinorGridY To t - MyG.MajorGridY + MyG.MinorGridY Step -MyG.MinorGridY
 
                         Y2 = CInt(Y1 + (MyG.Ymax - s) * deltapixelsperunitYe)
-                        g.DrawLine(Bpen, X1, Y2, Yodd, Y2)
+                        If s >= MyG.Ymin Then g.DrawLine(Bpen, X1, Y2, Yodd, Y2)
 
                     Next
                 End If
@@ -511,7 +511,7 @@ Partial Module MODgraphs
                     For s = t - MyG.MinorGridY To t - MyG.MajorGridY + MyG.MinorGridY Step -MyG.MinorGridY
 
                         Y2 = CInt(Y1 + (MyG.Ymax - s) * deltapixelsperunitYe)
-                        g.DrawLine(BpenMi, X1, Y2, XM, Y2)
+                        If s >= MyG.Ymin Then g.DrawLine(BpenMi, X1, Y2, XM, Y2)
 
                     Next
                 End If
@@ -565,7 +565,7 @@ Partial Module MODgraphs
                     For s = t - MyG.MinorGridY To t - MyG.MajorGridY + MyG.MinorGridY Step -MyG.MinorGridY
 
                         Y2 = CInt(Y1 + (s - MyG.Ymin) * deltapixelsperunitYe)
-                        g.DrawLine(Bpen, X1, Y2, Yodd, Y2)
+                        If s >= MyG.Ymin Then g.DrawLine(Bpen, X1, Y2, Yodd, Y2)
 
                     Next
                 End If
@@ -575,7 +575,7 @@ Partial Module MODgraphs
                     For s = t - MyG.MinorGridY To t - MyG.MajorGridY + MyG.MinorGridY Step -MyG.MinorGridY
 
                         Y2 = CInt(Y1 + (s - MyG.Ymin) * deltapixelsperunitYe)
-                        g.DrawLine(BpenMi, X1, Y2, XM, Y2)
+                        If s >= MyG.Ymin Then g.DrawLine(BpenMi, X1, Y2, XM, Y2)
 
                     Next
                 End If
