@@ -4,7 +4,8 @@ Imports DEEPEX2014
 ''' <summary>
 ''' Result graphs and tables drawn on a bitmap: a short profile with arrows keeps its marks and
 ''' labels, marks sit on the profile side, the extreme value before the last point is labelled,
-''' a table placed above a point ends at it, and the log axis closes at its right end.
+''' a table placed above a point ends at it, and the log axis closes at its right end and stops
+''' its minor Y marks at Ymin.
 ''' </summary>
 Public Class GraphPlotTests
 
@@ -104,6 +105,22 @@ Public Class GraphPlotTests
             g.Clear(Color.White)
             MODgraphs.DrawLogGraphAxesGR(g, 300, 300, 20, 250, MyG, f, f)
             Assert.True(b.GetPixel(170, 160).R < 128, "no closing grid line at x = 170")
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LogAxisMinorYTicksStopAtYmin()
+        ' Y 0 to 27, major 10, minor 2: below the major at 7 the minors are 5, 3, 1 and -1; the
+        ' one at -1 (y = 252, under the axis at y = 250) was drawn outside the plot; 3 is at y = 244
+        Dim MyG As New MODgraphs.GraphSetting With {.Xmin = 1, .Xmax = 1000, .Ymin = 0, .Ymax = 27, .ScaleX = 50, .ScaleY = -2,
+            .XaxisPen = Pens.Black, .YaxisPen = Pens.Black, .MajorGridPenX = Pens.Black, .MinorGridPenX = Pens.Black,
+            .MajorGridPenY = Pens.Black, .MinorGridPenY = Pens.Black, .UseMinorTickY = True, .TickSizeYmin = 10,
+            .MajorGridY = 10, .MinorGridY = 2, .Xtitle = "", .Ytitle = ""}
+        Using b As New Bitmap(300, 300), g As Graphics = Graphics.FromImage(b), f As New Font("Arial", 8)
+            g.Clear(Color.White)
+            MODgraphs.DrawLogGraphAxesGR(g, 300, 300, 20, 250, MyG, f, f)
+            Assert.True(b.GetPixel(25, 244).R < 128, "no minor tick at Y = 3")
+            Assert.Equal(Color.White.ToArgb, b.GetPixel(25, 252).ToArgb)
         End Using
     End Sub
 
