@@ -699,6 +699,7 @@ Partial Module MODgraphs
         MyPen.Width = 2
         g.FillRectangle(BrushWhite, Xo_legend, Yo_legend, Lunghezza, BoxHeight)
         g.DrawRectangle(MyPen, Xo_legend, Yo_legend, Lunghezza, BoxHeight)
+        MyPen.Dispose()
         XOvalue = Xo_legend + 5
         yo_text = Yo_legend + 5
         xo_text = Xo_legend + 25
@@ -711,6 +712,9 @@ Partial Module MODgraphs
             g.DrawString(MyD(index).Title, MyFont, MyBrush, xo_text + 10, yo_text)
             yo_text += 15
         Next
+        MyFont.Dispose()
+        MyBrush.Dispose()
+        BrushWhite.Dispose()
     End Sub
 
     ''' <summary>
