@@ -82,6 +82,7 @@ Partial Module MODgraphs
         PenP1.Width = 2
         g.FillRectangle(brush2, Xleg, Yleg, MaxTitleLength, LegHeigth)
         g.DrawRectangle(PenP1, Xleg, Yleg, MaxTitleLength, LegHeigth)
+        PenP1.Dispose()
         Xtmp = Xleg + 5
         Ytmp = Yleg + 5
         XtmpE = Xleg + 25
@@ -94,6 +95,9 @@ Partial Module MODgraphs
             g.DrawString(MyD(j).Title, Font1, brush1, XtmpE + 10, Ytmp)
             Ytmp += 15
         Next
+        Font1.Dispose()
+        brush1.Dispose()
+        brush2.Dispose()
     End Sub
 
 
