@@ -49,8 +49,6 @@ Partial Module MOD_WallElements
             Dim C As Integer
             Dim R As Integer
             Dim S As String
-            Dim BRUSH1 As New SolidBrush(System.Drawing.Color.Black)
-            BRUSH1.Dispose()
             Dim DivF As Double = 1
             Dim UnitUlF As String = MyInfo.UnitL
             Dim UnitF As String = MyInfo.UnitF
