@@ -638,15 +638,13 @@ Partial Module MOD_WallElements
 
                 '---write the min length criteria
                 If MyW.Shear_MinSize(ElX) >= 0 Then
+                    'write the actual values
+                    S3 = Math.Round(WSEC(MyW.WallProperty(ElX)).Diaphragm(0).Rv.D, 5) & "/ " & Math.Round(MyW.Shear_MinSize(ElX), 5)
                     If MyW.Shear_MeetsMinSize(ElX) = True Then
                         S2 = "OK: Meets min size req."
-                        'write the actual values
-                        S3 = Math.Round(WSEC(MyW.WallProperty(ElX)).Diaphragm(0).Rv.D, 5) & "/ " & Math.Round(MyW.Shear_MinSize(ElX), 5)
                     Else
                         S2 = "Warning: Does not meet min size req."
                         B = False
-                        'write the actual values
-                        S3 = Math.Round(WSEC(MyW.WallProperty(ElX)).Diaphragm(0).Rv.D, 5) & "/ " & Math.Round(MyW.Shear_MinSize(ElX), 5)
                     End If
                     ElXstageMin = ElXstageMin + 1
                 Else
