@@ -182,8 +182,7 @@ Partial Module MOD_Walls
         n = sheetname.Count - 1
         ReDim myratio(n)
         ReDim AcceptableSheets(n)
-        n = n - 1
-        sa = n + 1
+        sa = n
         If KeepSameMan = False Or Mymanu = "N/A" Then
             For i = 0 To sa
                 Dim iSHEET As New SheetPile
