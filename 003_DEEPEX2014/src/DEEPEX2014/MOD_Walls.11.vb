@@ -20,10 +20,6 @@ Partial Module MOD_Walls
     Sub WallToString(ByRef e As String, ByRef W As Wall, ByRef DIVS As String, ByRef MyVER As Double, ByRef Wi As WallInstance, ByRef ST As List(Of MOD_StageClass.Stage))
         If W.Name Is Nothing Then W.Name = " "
         Dim I As Integer, NB As Integer
-        ' Both values are read here and updated by the downgrade below. So the type and class
-        ' written later match the remapped ones.
-        Dim WType_Select As Integer = W.WallType
-        Dim Wtypeclass_Select As Integer = W.WallTypeClassIndex
         Dim SPs As SheetPile = W.Sheet
         ' Before 10.004, type 8 is stored as type 1, class 7, with the combined sheet as the sheet
         ' section. W is ByRef, so the caller's wall is changed too.
@@ -31,9 +27,11 @@ Partial Module MOD_Walls
             W.WallType = 1
             W.WallTypeClassIndex = 7
             SPs = W.CombinedSheet
-            WType_Select = W.WallType
-            Wtypeclass_Select = W.WallTypeClassIndex
         End If
+        ' Both values are read after the downgrade above. So the type and class written later
+        ' match the remapped ones.
+        Dim WType_Select As Integer = W.WallType
+        Dim Wtypeclass_Select As Integer = W.WallTypeClassIndex
         e &= W.Name & vbNewLine
         e &= Wi.X & DIVS & Wi.Top & DIVS & W.Econc & DIVS & W.Esteel & DIVS
         e &= W.Fc & DIVS & W.FyRebar & DIVS & W.FySteel & DIVS
