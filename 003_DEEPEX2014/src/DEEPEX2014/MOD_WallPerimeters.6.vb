@@ -278,8 +278,7 @@ Partial Module MOD_WallPerimeters
                     Dim BBL As New MOD_BracingLine3D.BracingLine3D
                     ' One line per support at this wall, placed at the support's elevation.
                     ' The support index links a wale loading pattern to this segment's design section.
-                    BBL = SetBracingLineBasic(DS.Supports(MyLIst(I)).Z, NN, NV, -1)
-                    BBL.SetWaleLoadingPatternFromOne(GetDSindex(WP), MyLIst(I), GetStartVertexDX(NN, NV), GetEndVertexDX(NN, NV), True)
+                    BBL = SetBracingLineBasic(DS.Supports(MyLIst(I)).Z, NN, NV, MyLIst(I), GetDSindex(WP))
                     ' Levels are numbered from 1 in list order and the elevation is rounded to 3
                     ' decimals. For example, the second support at -3.4567 gives "LEVEL 2: Elev.
                     ' -3.457".
@@ -300,13 +299,13 @@ Partial Module MOD_WallPerimeters
         Sub AddBracingLine(ByRef P3 As MOD_3D_Project.Project3D_Deep, ByVal ElevZ As Double, ByVal MyName As String, ByRef NN As List(Of NODE), ByRef NV As List(Of NODE_VAR))
             Dim val As New MOD_BracingLine3D.BracingLine3D
             ' Index -1 means no support, so no wale loading pattern is set.
-            val = SetBracingLineBasic(ElevZ, NN, NV, -1)
+            val = SetBracingLineBasic(ElevZ, NN, NV, -1, -1)
             val.Name = MyName
             AddBracingLine(P3, val)
 
         End Sub
 
-        Public Function SetBracingLineBasic(ByRef Elev As Double, ByRef NN As List(Of NODE), ByRef NV As List(Of NODE_VAR), ByRef SPindex As Integer) As MOD_BracingLine3D.BracingLine3D
+        Public Function SetBracingLineBasic(ByRef Elev As Double, ByRef NN As List(Of NODE), ByRef NV As List(Of NODE_VAR), ByRef SPindex As Integer, ByVal DSi As Integer) As MOD_BracingLine3D.BracingLine3D
 
             Dim BL As New MOD_BracingLine3D.BracingLine3D
 
@@ -315,9 +314,9 @@ Partial Module MOD_WallPerimeters
 
             BL.SetFromTwoNodes(PT1, PT2, Elev)
 
-            ' Only a non-negative support index sets a wale loading pattern.
+            ' Only a non-negative support index sets a wale loading pattern, on design section DSi.
             If SPindex >= 0 Then
-                BL.SetWaleLoadingPatternFromOne(Me.DSindex, SPindex, PT1, PT2, True)
+                BL.SetWaleLoadingPatternFromOne(DSi, SPindex, PT1, PT2, True)
             End If
 
             Return BL
