@@ -417,14 +417,10 @@ Partial Module MOD_Walls
             sum += MyW.EI(i, n)
         Next
         sum /= (nD - nST + 1)
+        ' BaseEI holds the incoming EI when adding to it, and stays zero otherwise.
         For i As Integer = nST To nD
-            MyW.EI(i, n) = sum
+            MyW.EI(i, n) = sum + BaseEI(i - nST)
         Next
-        If AddToValue Then
-            For i As Integer = nST To nD
-                MyW.EI(i, n) += BaseEI(i - nST)
-            Next
-        End If
 
 
     End Sub
