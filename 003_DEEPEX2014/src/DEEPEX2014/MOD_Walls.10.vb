@@ -529,7 +529,7 @@ Partial Module MOD_Walls
                 ' ListOfSizes.
                 ListOfSizes_INT(LimitUpper) = i
                 ListOfSizes_DBL(LimitUpper) = (ListOfSizes(i) * DS.ProjectInfo.ConvLD)
-                ListOfSizes_STR(LimitUpper) = CStr(ListOfSizes(i) * DS.ProjectInfo.ConvLD) & ", Stress check= " & CStr(Math.Round(ListOfratios(i), 3))
+                ListOfSizes_STR(LimitUpper) = CStr(CurSize) & ", Stress check= " & CStr(Math.Round(ListOfratios(i), 3))
                 Try
                     If CurSize <= Dim1 Then
                         Dim1 = CurSize
