@@ -575,7 +575,6 @@ Partial Module MOD_WavePressures
                     porosityList.Add(nPor)
                     Dim Nstab As Double = CalculateWaveDamageSpecificMethod(WaveDamageMethod, nWAVES, slopeAngle, sd, w, xi_m, nPor, MyN, kd, Cpl, Cs, Hm0, Hbreak, xi_s1)
                     res.Nstab_NotAdjusted = Nstab
-                    res.Nstab = Nstab
                     res.kd = kd
                     res.Nstab = Nstab * mf
                     res.nPOR = nPor
