@@ -19,13 +19,9 @@ Partial Module MOD_WavePressures
             Tm1_0 = Tp / 1.1
             If MyXML IsNot Nothing Then MyXML.Add_FractionSimple("T", "m1_0", "T", "p", "1.1", "", CStr(Math.Round(Tm1_0, 3)), "sec approximate")
             'Get berm dimensions, etc for water side
-            Try
-                ' Any exception here is passed on to the caller, so no runup is computed from an
-                ' unset berm_dim.
-                berm_dim = WaveRunUpSetBermDimensions(ST, g, MyWaveSide, Hmo, Tm1_0, DS.ProjectInfo, MyXML)
-            Catch ex As Exception
-                Throw
-            End Try
+            ' Any exception here is passed on to the caller, so no runup is computed from an
+            ' unset berm_dim.
+            berm_dim = WaveRunUpSetBermDimensions(ST, g, MyWaveSide, Hmo, Tm1_0, DS.ProjectInfo, MyXML)
             ' The starting runup guess for the iteration is 1.5·Hmo, for example 3.0 for Hmo =
             ' 2.0. The unbermed branch also passes it as R.
             Dim R_start As Double = 1.5 * Hmo
