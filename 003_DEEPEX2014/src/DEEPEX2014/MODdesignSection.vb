@@ -40,8 +40,6 @@ Partial Public Class DesignSection
     ''' trailing cells as Nothing.
     ''' </summary>
     Public Sub Generate_AssumptionsQuickTable(ByRef S(,) As String, ByRef MyN As Integer, ByRef ST As Stage, ByRef GWT As GroundWater, ByRef MyI As ProjectInformation, ByRef MyFont As Drawing.Font, ByRef P3 As Project3D_Deep)
-        Dim myBrush = New SolidBrush(Color.Black)
-        myBrush.Dispose()
         Dim extCase As String
         Dim myString As String
         Dim TableTITLE As String = ""
