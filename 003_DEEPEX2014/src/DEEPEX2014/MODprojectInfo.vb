@@ -337,21 +337,17 @@ Public Module MODprojectInfo
     End Sub
     Public Function PrintHeader(ByVal MyI As ProjectInformation, ByVal MyXo As Integer, ByVal MyYo As Integer, ByRef ev As PrintPageEventArgs, ByVal MyPGN As Integer, ByRef P3 As MOD_3D_Project.Project3D_Deep) As Integer
         Dim myFont As Font
-        Dim MyFontSize As Integer
         Dim MyYin As Double, MyXin As Double
         Dim MyX As Single, myY As Single
         Dim myW As Single, myH As Single
         Dim linePen As Pen
         Dim fillBrush As SolidBrush
 
-        MyFontSize = 14
         MyYin = MyYo
         MyXin = MyXo
-        myFont = New Font("Arial", MyFontSize, FontStyle.Bold)
         linePen = New Pen(Color.Black)
         fillBrush = New SolidBrush(Color.Black)
         linePen.Width = 1.0#
-        myFont.Dispose()
         myFont = New Font("Times New Roman", 18, FontStyle.Bold)
         ev.Graphics.DrawString(MyI.Company, myFont, fillBrush, MyXin, MyYin)
         myFont.Dispose()
