@@ -166,9 +166,7 @@ Module MOD_YIELDPOINT
         Public Shared Function ParseDoubleAttribute(ByRef val As String, ByVal InitVal As Double) As Double
 
             ' InitVal is returned when the attribute is empty or not a valid number.
-            ParseDoubleAttribute = InitVal
-
-            If val = "" Then Exit Function
+            If val = "" Then Return InitVal
             Try
                 Return CDbl(val)
             Catch ex As Exception
