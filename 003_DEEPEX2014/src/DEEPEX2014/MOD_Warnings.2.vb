@@ -307,7 +307,6 @@ DONE_Warnings_WallFriction:
             End If
 
         End If
-REBOOm:
 
 
         ' Below-grade pressure type 1 always adds warning 62, with no comparison.
