@@ -292,26 +292,15 @@ Partial Module MODgraphs
     ''' Draws one data point as a marker, with optional value labels.
     ''' </summary>
     Public Sub DrawMarkAtXYGR(ByRef g As Graphics, ByRef MyWidth As Integer, ByRef MyHeight As Integer, ByVal Xo As Integer, ByVal Yo As Integer, ByRef MyD1 As DataSeriesSettings, ByRef MyG As GraphSetting, ByVal Xval As Double, ByVal Yval As Double, ByRef MyFont As Font)
-        Dim MyMarkSize As Integer, Xo1 As Integer, Xo2 As Integer, Yo1 As Integer, Yo2 As Integer
-        Dim MyPen As Pen
         Dim MyBrush As SolidBrush
-        Dim MarkType As Integer
         Dim MyString As String
         Dim MyScalX As Double, ScalY As Double
         Dim YnewPosizione As Integer, XnewPosizione As Integer
         Dim YvalInizialew As Double, XvalInizialew As Double
         Dim Xnewo As Integer, Ynewo As Integer
-        Dim Xnew1 As Integer, Ynew1 As Integer, Xnew2 As Integer, Ynew2 As Integer
-        Dim Xnew3 As Integer, Ynew3 As Integer
 
-        MyMarkSize = MyD1.MarkSize
-        MyPen = New Pen(Color.Black)
         MyBrush = New SolidBrush(Color.Empty)
         MyBrush.Color = MyD1.BackColor
-        MyPen.Width = 1
-        MyPen.DashStyle = Drawing2D.DashStyle.Solid
-        MyPen.Color = MyD1.ForeColor
-        MarkType = MyD1.MarkStyle
         MyScalX = MyG.ScaleX
         ScalY = MyG.ScaleY
 
@@ -351,12 +340,7 @@ Partial Module MODgraphs
                     YvalInizialew = MyG.Ymax
                 End If
 
-                ' The marker shapes below are stroked with the series pen, not the pen built
-                ' above.
-                MyPen = MyD1.MyPen
-
-                ' Any exception in this Try block is swallowed, and the shape drawing after it is
-                ' then skipped.
+                ' Any exception in this Try block is swallowed.
                 Xnewo = CInt(Xo + (Xval - XvalInizialew) * XnewPosizione * MyScalX)
                 Ynewo = CInt(Yo + (Yval - YvalInizialew) * YnewPosizione * ScalY)
 
@@ -365,7 +349,6 @@ Partial Module MODgraphs
 
                 If MyD1.MarkStyle > 0 Then
                     DrawMarkGR(g, MyWidth, MyHeight, Xnewo, Ynewo, MyD1)
-                    MarkType = 0
                 End If
 
                 'Scrivo valori se richiesto
@@ -393,68 +376,8 @@ Partial Module MODgraphs
                 End If
 
             Catch ex As Exception
-                MarkType = 0
-            End Try
 
-            ' MarkType codes: 0 none, 1 plus, 2 X, 3 square, 4 circle, 5 triangle.
-            Select Case MarkType
-                Case 0
-                    'Nothing
-                Case 1
-                    Xo1 = CInt(Xnewo - MyMarkSize / 2)
-                    Yo1 = CInt(Ynewo - MyMarkSize / 2)
-                    If MyD1.UseBackColor Then
-                        g.FillRectangle(MyBrush, Xo1, Yo1, MyMarkSize, MyMarkSize)
-                    End If
-                    Xo2 = CInt(Xnewo + MyMarkSize / 2)
-                    Yo2 = CInt(Ynewo + MyMarkSize / 2)
-                    g.DrawLine(MyPen, Xnewo, Yo1, Xnewo, Yo2)
-                    g.DrawLine(MyPen, Xo1, Ynewo, Xo2, Ynewo)
-                Case 2
-                    Xo1 = CInt(Xnewo - MyMarkSize / 2)
-                    Yo1 = CInt(Ynewo - MyMarkSize / 2)
-                    Xo2 = CInt(Xnewo + MyMarkSize / 2)
-                    Yo2 = CInt(Ynewo + MyMarkSize / 2)
-                    If MyD1.UseBackColor Then
-                        g.FillRectangle(MyBrush, Xo1, Yo1, MyMarkSize, MyMarkSize)
-                    End If
-                    g.DrawLine(MyPen, Xo1, Yo1, Xo2, Yo2)
-                    g.DrawLine(MyPen, Xo1, Yo2, Xo2, Yo1)
-                Case 3
-                    Xo1 = CInt(Xnewo - MyMarkSize / 2)
-                    Yo1 = CInt(Ynewo - MyMarkSize / 2)
-                    If MyD1.UseBackColor Then
-                        g.FillRectangle(MyBrush, Xo1, Yo1, MyMarkSize, MyMarkSize)
-                    End If
-                    g.DrawRectangle(MyPen, Xo1, Yo1, MyMarkSize, MyMarkSize)
-                Case 4
-                    Xo1 = CInt(Xnewo - MyMarkSize / 2)
-                    Yo1 = CInt(Ynewo - MyMarkSize / 2)
-                    If MyD1.UseBackColor Then
-                        g.FillEllipse(MyBrush, Xo1, Yo1, MyMarkSize, MyMarkSize)
-                    End If
-                    g.DrawEllipse(MyPen, Xo1, Yo1, MyMarkSize, MyMarkSize)
-                Case 5
-                    Dim Myline As GraphicsPath
-                    Myline = New GraphicsPath
-                    Xnew1 = Xnewo
-                    Ynew1 = CInt(Ynewo - MyMarkSize / 2)
-                    Xnew2 = CInt(Xnewo - MyMarkSize / 2)
-                    Ynew2 = CInt(Ynewo + MyMarkSize / 2)
-                    Try
-                        Myline.AddLine(Xnew1, Ynew1, Xnew2, Ynew2)
-                        Xnew3 = CInt(Xnewo + MyMarkSize / 2)
-                        Ynew3 = CInt(Ynewo + MyMarkSize / 2)
-                        Myline.AddLine(Xnew1, Ynew1, Xnew3, Ynew3)
-                        Myline.AddLine(Xnew2, Ynew2, Xnew3, Ynew3)
-                        If MyD1.UseBackColor Then
-                            g.FillPath(MyBrush, Myline)
-                        End If
-                        g.DrawPath(MyPen, Myline)
-                    Catch g_ex As Exception
-                        MyString = g_ex.ToString
-                    End Try
-            End Select
+            End Try
         End If
     End Sub
 
