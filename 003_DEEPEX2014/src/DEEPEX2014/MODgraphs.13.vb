@@ -398,15 +398,9 @@ Partial Module MODgraphs
     End Sub
     Sub PrintMarkAtXY(ByRef target As PrintPageEventArgs, ByVal Xo As Integer, ByVal Yo As Integer, ByRef MyD1 As DataSeriesSettings, ByRef MyG As GraphSetting, ByVal Xval As Double, ByVal Yval As Double, ByRef MyWidth As Integer, ByRef MyHeight As Integer)
         Dim g As Graphics = target.Graphics
-        Dim n As Integer = MyD1.MarkSize
-        Dim scale As Integer = 1
-        Dim myPen As New Pen(Color.Black)
         Dim MyBrush As New SolidBrush(Color.Empty)
         MyBrush.Color = MyD1.BackColor
-        myPen.Width = 1.0F
-        myPen.DashStyle = Drawing2D.DashStyle.Solid
-        myPen.Color = MyD1.ForeColor
-        Dim x0, y0, x1, y1 As Integer, MarkerStyle As Integer = MyD1.MarkStyle, YT As String
+        Dim YT As String
         Dim Xscale1 As Double = MyG.ScaleX, Yscale1 As Double = MyG.ScaleY, pos, pose As Integer
         Dim Ys As Double, Xs As Double
         Dim myfont As New Font("Arial", 8, FontStyle.Regular)
@@ -437,16 +431,12 @@ Partial Module MODgraphs
                     pose = -1
                     Ys = MyG.Ymax
                 End If
-                ' This replaces the ForeColor pen built above, so the markers below are drawn with
-                ' the series line pen.
-                myPen = MyD1.MyPen
                 X0tri = CInt(Xo + (Xval - Xs) * pos * Xscale1)
                 Y0tri = CInt(Yo + (Yval - Ys) * pose * Yscale1)
                 If (MyD1.MarkStyle = 0) Then
                 End If
                 If (MyD1.MarkStyle > 0) Then
                     DrawMark(g, X0tri, Y0tri, MyD1)
-                    MarkerStyle = 0
                 End If
                 If (MyD1.ShowXvalues = True And MyD1.ShowYvalues = True) Then
                     X0tri = CInt(Xo + (Xval - Xs) * pos * Xscale1)
@@ -473,60 +463,7 @@ Partial Module MODgraphs
                     End If
                 End If
             Catch ex As Exception
-                Exit Sub
             End Try
-            ' This block runs only when the Try above completed, using the X0tri and Y0tri it set.
-            Select Case MarkerStyle
-                Case 0
-                    Exit Sub
-                Case 1 'plus
-                    x0 = CInt(X0tri - scale * n / 2)
-                    y0 = CInt(Y0tri - scale * n / 2)
-                    ' The fill is drawn before the outline so the outline stays visible on top.
-                    If (MyD1.UseBackColor = True) Then g.FillRectangle(MyBrush, x0, y0, n, n)
-                    x1 = CInt(X0tri + scale * n / 2)
-                    y1 = CInt(Y0tri + scale * n / 2)
-                    g.DrawLine(myPen, X0tri, y0, X0tri, y1)
-                    g.DrawLine(myPen, x0, Y0tri, x1, Y0tri)
-                Case 2 ' cross
-                    x0 = CInt(X0tri - scale * n / 2)
-                    y0 = CInt(Y0tri - scale * n / 2)
-                    x1 = CInt(X0tri + scale * n / 2)
-                    y1 = CInt(Y0tri + scale * n / 2)
-                    If (MyD1.UseBackColor = True) Then g.FillRectangle(MyBrush, x0, y0, n, n)
-                    g.DrawLine(myPen, x0, y0, x1, y1)
-                    g.DrawLine(myPen, x0, y1, x1, y0)
-                Case 3 ' square
-                    x0 = CInt(X0tri - scale * n / 2)
-                    y0 = CInt(Y0tri - scale * n / 2)
-                    If (MyD1.UseBackColor = True) Then g.FillRectangle(MyBrush, x0, y0, n, n)
-                    g.DrawRectangle(myPen, x0, y0, n, n)
-                Case 4 ' circle
-                    x0 = CInt(X0tri - scale * n / 2)
-                    y0 = CInt(Y0tri - scale * n / 2)
-                    If (MyD1.UseBackColor = True) Then g.FillEllipse(MyBrush, x0, y0, n, n)
-                    g.DrawEllipse(myPen, x0, y0, n, n)
-                Case 5 ' triangle
-                    Dim path As New GraphicsPath
-                    x0 = X0tri
-                    y0 = CInt(Y0tri - scale * n / 2)
-                    x1 = CInt(X0tri - scale * n / 2)
-                    y1 = CInt(Y0tri + scale * n / 2)
-                    Try
-                        path.AddLine(x0, y0, x1, y1)
-                        ' X0tri and Y0tri are reused here as the bottom-right corner; they are not
-                        ' read again after this case.
-                        X0tri = CInt(X0tri + scale * n / 2)
-                        Y0tri = CInt(Y0tri + scale * n / 2)
-                        path.AddLine(x0, y0, X0tri, Y0tri)
-                        path.AddLine(x1, y1, X0tri, Y0tri)
-                        If (MyD1.UseBackColor = True) Then g.FillPath(MyBrush, path)
-                        g.DrawPath(myPen, path)
-                    Catch ex As Exception
-                        YT = ex.ToString
-                        YT = YT
-                    End Try
-            End Select
         End If
     End Sub
 
