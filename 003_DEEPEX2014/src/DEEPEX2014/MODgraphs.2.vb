@@ -214,10 +214,11 @@ Namespace DEEPEX2014
                     ' throws and the Catch skips the whole series.
                     MyPen.Color = Color.FromArgb(Transparent1, MyPen.Color.R, MyPen.Color.G, MyPen.Color.B)
                 End If
-                Xt0 = Xo + (PT(Math.Max(iStart - 1, 0)).X - X) * X1 * scaleX
-                If MyG.LogScaleX Then Xt0 = Xo + (Math.Log(PT(Math.Max(iStart - 1, 0)).X, 10) - logXaxis) * X1 * scaleX
+                Dim P0 As Dpoint = PT(Math.Max(iStart - 1, 0))
+                Xt0 = Xo + (P0.X - X) * X1 * scaleX
+                If MyG.LogScaleX Then Xt0 = Xo + (Math.Log(P0.X, 10) - logXaxis) * X1 * scaleX
 
-                Yt0 = Yo + (PT(Math.Max(iStart - 1, 0)).Y - Y) * Y1 * scaleY
+                Yt0 = Yo + (P0.Y - Y) * Y1 * scaleY
                 If MyG.LogScaleX = False Then
                     If MyD.MarkStyle = 0 Then
                         ' With iStart = 1 this matches the first overload.
