@@ -8,7 +8,7 @@ Imports DEEPEX2014
 Public Class GraphDrawTests
 
     ' dark pixels of bmp in the box (x0, y0)-(x1, y1)
-    Private Shared Function DarkIn(bmp As Bitmap, x0 As Integer, y0 As Integer, x1 As Integer, y1 As Integer) As Integer
+    Friend Shared Function DarkIn(bmp As Bitmap, x0 As Integer, y0 As Integer, x1 As Integer, y1 As Integer) As Integer
         Dim n As Integer = 0
         For y As Integer = y0 To y1
             For x As Integer = x0 To x1

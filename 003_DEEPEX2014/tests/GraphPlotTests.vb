@@ -71,12 +71,7 @@ Public Class GraphPlotTests
             g.Clear(Color.White)
             Dim ev As New Printing.PrintPageEventArgs(g, New Rectangle(0, 0, 200, 100), New Rectangle(0, 0, 200, 100), Nothing)
             MODgraphs.DrawDataSeries_ChangeValsP(ev, 20, 20, New MODgraphs.DataSeriesSettings, MyG, {0, 1, 5, 2}, {0, 1, 2, 3}, 3, 2, False, 200, 100)
-            Dim dark As Integer = 0
-            For y As Integer = 20 To 45
-                For x As Integer = 75 To 100
-                    If b.GetPixel(x, y).R < 128 Then dark += 1
-                Next
-            Next
+            Dim dark As Integer = GraphDrawTests.DarkIn(b, 75, 20, 100, 45)
             Assert.True(dark > 0, "no label pixels right of the maximum")
         End Using
     End Sub
