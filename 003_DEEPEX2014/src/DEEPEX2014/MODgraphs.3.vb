@@ -236,7 +236,7 @@ Partial Module MODgraphs
     End Sub
 
     Public Function DrawAxes_Xlog(ByRef g As Graphics, ByRef SCLx As Double, ByRef SCLy As Double, ByRef Xo As Integer, ByRef Yo As Integer, ByRef MyG As GraphSetting, ByRef MyWidth As Integer, ByRef MyHeight As Integer, ByRef XSP As Integer, ByRef YSP As Integer) As Double
-        Dim MyPen As New Pen(Color.Black)
+        Dim MyPen As Pen
         Dim PenIn, PenOut As Pen, Xbig, Xsmall, Ysmall As Integer, cnt, maxY, Xt, Xscl, Yt, Yscl, Y_, Yaxis_ As Integer, Yaxis, Xaxis1, Xaxis, Xaxis2, Xmn As Double, Xaxis_, mCount, nn, pwr As Integer
         Dim TekenFont As New Font("Arial", 12, FontStyle.Bold)
         Dim TekenBrush As New SolidBrush(Color.Black)
@@ -244,7 +244,6 @@ Partial Module MODgraphs
         Dim A1 As Double = 1
         Xaxis = MyG.Xmin
         PenIn = MyG.MinorGridPenX
-        MyPen.Dispose()
         MyPen = MyG.MajorGridPenX
         pwr = 1
         ' A log axis cannot start at 0, and the walk below starts from 1 when Xmin is below 10,
