@@ -25,13 +25,10 @@ Partial Module MODgraphs
         Dim xx3, yy3, xa, xi, yi As Integer
         Dim number As Object
         Dim number2 As Object
-        Dim MyPen As Pen = New Pen(Color.Black)
+        Dim MyPen As Pen = MyD1.MyPen
         Dim MyBrush As SolidBrush = New SolidBrush(Color.Empty)
         MyBrush.Color = MyD1.BackColor
         s = MyD1.MarkSize
-        MyPen.Width = 1
-        MyPen.DashStyle = Drawing2D.DashStyle.Solid
-        MyPen.Color = MyD1.ForeColor
 
 
         Dim k As Integer = MyD1.MarkStyle
@@ -77,8 +74,6 @@ Partial Module MODgraphs
                 ' so the maximum sits at Xo or Yo. With Xmax = 10 and sx = 50, Xval = 4 gives xi =
                 ' Xo + 300.
                 If MyG.ReverseY = False Then p = 1 : YMA = MyG.Ymin Else p = -1 : YMA = MyG.Ymax
-                MyPen.Dispose()
-                MyPen = MyD1.MyPen
 
 
 
@@ -193,7 +188,6 @@ Partial Module MODgraphs
 
         End If
 
-        If MyPen IsNot MyD1.MyPen Then MyPen.Dispose()
         MyBrush.Dispose()
         Fonter.Dispose()
         g.Dispose()
