@@ -70,7 +70,11 @@ Partial Module MODsoils
                     Case "Soil"  'this is easier than looking for children with underscores
                         iSoil += 1
 
-                        S.Add(New Soil(False))
+                        If iSoil < S.Count Then
+                            S(iSoil) = New Soil(False)
+                        Else
+                            S.Add(New Soil(False))
+                        End If
                         S(iSoil).ReadFromXML(n.ChildNodes)
 
 
