@@ -271,10 +271,10 @@ Partial Module MODsoils
                     rock.RockStrengthModel = BarAV_Compute_Enum.Eberhardt2015
                     rock = AssignStrengthParameters(rock, strength, 3000, 4500, 0.0000001, 42, 55, 28 * UCSTOBondRatio, 0.85)
                 Case Else ' Default for unknown rock types
-                    rock.Description = "Unknown Rock Type"
+                    rock.Description = GetRockTypeName(rockType)
                     rock.gt = 140
                     rock.v = 0.25
-                    rock = AssignStrengthParameters(rock, strength, 1000, 3000, 0.000001, 30, 40, 15, 0.7)
+                    rock = AssignStrengthParameters(rock, strength, 1000, 3000, 0.000001, 30, 40, 15 * UCSTOBondRatio, 0.7)
             End Select
             ' The default argument 0 passes this test, so the group's model is kept only when a
             ' negative value is passed.
