@@ -23,7 +23,7 @@ Partial Module MODsoils
         S.LIMmD_mE = -5
         S.LIMmD_Rur = -5
         S.LIMmD_Su = -5
-        S.LIMmU_c = -5
+        S.LIMmU_c = 5
         S.LIMmU_E = 5
         S.LIMmU_Fr = 5
         S.LIMmU_K = 5
