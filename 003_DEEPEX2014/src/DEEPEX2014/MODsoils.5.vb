@@ -35,10 +35,10 @@ Partial Module MODsoils
         DFR = Math.Min(DFR, FR)
         'http://www.geotechdata.info/geotechnical/coulombs-lateral-pressure-theory.html
         kas = ((Math.Sin(Bwall + FR) * Math.Sin(Bwall + FR)) / (Math.Sin(Bwall) * Math.Sin(Bwall) * Math.Sin(Bwall - DFR) * ((1 + Math.Sqrt((Math.Sin(FR + DFR) * Math.Sin(FR - aSUR)) / (Math.Sin(Bwall - DFR) * Math.Sin(Bwall + aSUR)))) ^ 2)))
-        Dim part_b As Double
+        Dim part_b As Double = 1
         Dim part_d As Double
         Dim part_c As Double
-        part_c = ((part_b * (Math.Sin(Bwall + aSUR) * Math.Sin(Bwall - DFR) + Math.Sin(FR + DFR) * Math.Sin(FR - aSUR))) + (2 * part_d * Math.Sin(Bwall) * Math.Cos(FR) * Math.Cos(Bwall + aSUR - FR - DFR))) - (2 * (((part_b * Math.Sin(Bwall + aSUR) * Math.Sin(FR - aSUR)) + part_d * Math.Sin(Bwall) * Math.Cos(FR) * (part_b * Math.Sin(Bwall - DFR) * Math.Sin(FR + DFR) + part_d * Math.Sin(Bwall) * Math.Cos(FR))) ^ 0.5))
+        part_c = ((part_b * (Math.Sin(Bwall + aSUR) * Math.Sin(Bwall - DFR) + Math.Sin(FR + DFR) * Math.Sin(FR - aSUR))) + (2 * part_d * Math.Sin(Bwall) * Math.Cos(FR) * Math.Cos(Bwall + aSUR - FR - DFR))) - (2 * ((((part_b * Math.Sin(Bwall + aSUR) * Math.Sin(FR - aSUR)) + part_d * Math.Sin(Bwall) * Math.Cos(FR)) * (part_b * Math.Sin(Bwall - DFR) * Math.Sin(FR + DFR) + part_d * Math.Sin(Bwall) * Math.Cos(FR))) ^ 0.5))
 
         kas = (Math.Sin(Bwall + aSUR) / (Math.Sin(Bwall) * Math.Sin(Bwall) * Math.Sin((Bwall + aSUR) - FR - DFR) * Math.Sin((Bwall + aSUR) - FR - DFR))) * part_c
 
