@@ -78,9 +78,9 @@ Partial Module MODsoils
             If FR <> 0 Then C = myVal1 / FR
             C = Math.Max(C, -1)
             C = Math.Min(C, +1)
-            ' B is stepped by 0.1 per block. CInt rounds to nearest rather than truncating, and
+            ' B is stepped by 0.1 per block. Math.Floor picks the block at or below B, and
             ' the cap of 10 sends any B above 1 to the last block.
-            kup = CInt(B / 0.1)
+            kup = CInt(Math.Floor(B / 0.1))
             kval = kup + 1
             kup = Math.Min(kup, Item_RockType_Diabase)
             kval = Math.Min(kval, Item_RockType_Diabase)
@@ -88,7 +88,7 @@ Partial Module MODsoils
             Cval = 0.1 * kval
             ' FR columns step by 2 degrees and sit in tab field Bup + 2. Example FR = 30: Bup =
             ' 15, DupS = 30, Bnext = 16, DupE = 32, fields 17 and 18.
-            Bup = CInt(FR / 2)
+            Bup = CInt(Math.Floor(FR / 2))
             Bup = Math.Min(Bup, Item_RockType_Phyllite)
             DupS = Bup * 2
             Bnext = Bup + 1
