@@ -97,6 +97,8 @@ Partial Module MODsoils
         ' The note's offset grows with the soil count: with 4 soils, i = 3 and it sits 120 below
         ' MyYo.
         g.DrawString(MyNote, setFont, br, MyXo, MyYo + (i + 3) * 20)     'V22.0.14.2
+        setFont.Dispose()
+        br.Dispose()
 
     End Sub
 
