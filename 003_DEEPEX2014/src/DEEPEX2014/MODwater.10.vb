@@ -386,6 +386,12 @@ Partial Module MODwater
                     Call FlowNetCalculator.Solve_FiniteDifferenceFlowMultipleWallsTransientFlow(n, WaterFlowSuggestedIterations(MyBR, MySoils, Math.Max(MyST.Water.Z, MyST.Water.Zexc)), MyST, OptSingle, MyI.UnitSystem, MySoils, tempUserCode, DS, MyBR,
                                                             UseCustomLineMode, P3)
                     Call FlowNetCalculator.Calculate_GWT_SoilStresses_MultWALLS(MyST.Pwp, n, MyBR, MyI.UnitSystem, MySoils, DS, tempUserCode, P3, MyST)
+
+                    Try
+                        Call Calculate_GWT_FShyd(MyST.Pwp, n, DS, MyI.UnitSystem, tempUserCode, P3)
+                    Catch ex As Exception
+
+                    End Try
                 End If
 
             Case 4
