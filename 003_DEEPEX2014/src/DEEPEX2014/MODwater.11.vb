@@ -41,15 +41,15 @@ Partial Module MODwater
         Catch ex As Exception
             ' This handler runs when the arrays were never created or the node count changed. The
             ' head and face pressure arrays are recreated without Preserve, so values from earlier
-            ' stages are dropped.
+            ' stages are dropped. The wave and flow arrays keep theirs when their node count fits.
             ReDim MyW.HTL(MyW.Nd, nStages)
             ReDim MyW.HTR(MyW.Nd, nStages)
             ReDim MyW.WpresL(MyW.Nd, nStages)
             ReDim MyW.WpresR(MyW.Nd, nStages)
-            ReDim Preserve MyW.uWaveL(MyW.Nd, nStages)
-            ReDim Preserve MyW.uWaveR(MyW.Nd, nStages)
-            ReDim Preserve MyW.uFlowL(MyW.Nd, nStages)
-            ReDim Preserve MyW.uFlowR(MyW.Nd, nStages)
+            If MyW.uWaveL IsNot Nothing AndAlso MyW.uWaveL.GetUpperBound(0) = MyW.Nd Then ReDim Preserve MyW.uWaveL(MyW.Nd, nStages) Else ReDim MyW.uWaveL(MyW.Nd, nStages)
+            If MyW.uWaveR IsNot Nothing AndAlso MyW.uWaveR.GetUpperBound(0) = MyW.Nd Then ReDim Preserve MyW.uWaveR(MyW.Nd, nStages) Else ReDim MyW.uWaveR(MyW.Nd, nStages)
+            If MyW.uFlowL IsNot Nothing AndAlso MyW.uFlowL.GetUpperBound(0) = MyW.Nd Then ReDim Preserve MyW.uFlowL(MyW.Nd, nStages) Else ReDim MyW.uFlowL(MyW.Nd, nStages)
+            If MyW.uFlowR IsNot Nothing AndAlso MyW.uFlowR.GetUpperBound(0) = MyW.Nd Then ReDim Preserve MyW.uFlowR(MyW.Nd, nStages) Else ReDim MyW.uFlowR(MyW.Nd, nStages)
         End Try
 
         Dim Balanced As Boolean = False 'balanced or hydrostatic movement
@@ -373,7 +373,7 @@ Partial Module MODwater
                                 dpthml(i) = MyBL.MyLayers(i).EL - MyBL.MyLayers(i + 1).EL
                             End If
                             If ((MyBL.MyLayers(i + 1).EL < w) And
-                                (MyBL.MyLayers(i).EL < Ysurface_Right) And
+                                (MyBL.MyLayers(i).EL < Ysurface_Left) And
                                 (MyBL.MyLayers(i).EL > w)) Then
                                 dpthml(i) = MyBL.MyLayers(i).EL - w
                             End If
