@@ -68,7 +68,7 @@ Partial Module MODwater
             Case WaterModes.NetMode, WaterModes.kCalculator
                 ' Points at or right of the wall's right face use the level Zexc, others use Z.
                 ' Max(..., 0) gives zero pressure above the water level, never suction.
-                If X >= DS.Staging(WallIndex).MyWall.X + DS.Staging(0).MyWall.W Then
+                If X >= DS.Staging(WallIndex).MyWall.X + DS.Staging(WallIndex).MyWall.W Then
 
                     WW = Math.Max(DS.Staging(WallIndex).S(MyN).Water.Zexc - EL, 0) * DS.Staging(0).Water.g / Wref
                 Else
