@@ -93,9 +93,9 @@ Partial Module MODwater
         Ny1 = CInt(Int((DS.Staging(1).MyWall.X - DS.Staging(0).MyWall.X - DS.Staging(0).MyWall.W) / DX))
         DXW = (DS.Staging(1).MyWall.X - DS.Staging(0).MyWall.X - DS.Staging(0).MyWall.W) / Ny1
 
-        ' Nothing caps DX against this right strip. If the strip is narrower than DX, Nx2 is 0 and
-        ' DX2 is a Double division by zero.
-        Nx2 = CInt(Int((GRF.Xmax - DS.Staging(1).MyWall.X - DS.Staging(1).MyWall.W) / DX))
+        ' Nothing caps DX against this right strip. If the strip is narrower than DX, Nx2 is held
+        ' at 1 so the strip still gets one interval.
+        Nx2 = Max(1, CInt(Int((GRF.Xmax - DS.Staging(1).MyWall.X - DS.Staging(1).MyWall.W) / DX)))
         DX2 = (GRF.Xmax - DS.Staging(1).MyWall.X - DS.Staging(1).MyWall.W) / Nx2
         '
         Nx = Nx1 + 1 + Ny1 + Nx2 + 1  'n. punti griglia in direzione X
@@ -443,7 +443,7 @@ Partial Module MODwater
         End If
         If Pw(nxW1R, 0).X <> DS.Staging(1).MyWall.X Then
             For i = 0 To Pw.GetUpperBound(0)
-                If Pw(i, 0).X = DS.Staging(0).MyWall.X Then
+                If Pw(i, 0).X = DS.Staging(1).MyWall.X Then
                     nxW1R = i
                     nxW2R = i + 1
                     Exit For
@@ -529,8 +529,8 @@ Partial Module MODwater
             Next
             Pw(nxW1R, nyWR).ClosedFlow = True
             Pw(nxW1R, nyWR).DefinedHead = False
-            Pw(nxW1R, nyWR).H = GWTz
-            Pw(nxW1R, nyWR).Ho = GWTz
+            Pw(nxW1R, nyWR).H = GWTZexc
+            Pw(nxW1R, nyWR).Ho = GWTZexc
             Set_StandardGWTboundary(Pw, nxW1R, j, 7)
             Pw(nxW2R, j).ClosedFlow = True
             Pw(nxW2R, j).DefinedHead = False
