@@ -145,6 +145,7 @@ Partial Module MODwater
             ' Errors are only shown and not rethrown; the caller continues.
             MsgBox(ex.ToString)
             MyST.FlowNetIsCalculated = False
+            Return
         End Try
 
         MyST.FlowNetIsCalculated = True
