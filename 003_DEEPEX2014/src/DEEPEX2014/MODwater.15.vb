@@ -134,10 +134,10 @@ newN:
             ' Columns are walked right to left, stopping once the column to the left is at or
             ' inside maxX.
             For I = Min(NX, Ny_A.GetUpperBound(0)) To 1 Step -1
+                TargetJ = Ny_A(I)
                 If Pw(I - 1, TargetJ).X <= maxX Then
                     Exit Sub
                 End If
-                TargetJ = Ny_A(I)
                 If Pw(I, TargetJ).Y > GWT.Zexc Then
 
 
@@ -729,8 +729,8 @@ WaterLineDone:
             Next J
             Pw(0, Ny).ClosedFlow = True
             Pw(0, Ny).DefinedHead = False
-            Pw(0, Ny).Ho = HR
-            Pw(0, Ny).H = HR
+            Pw(0, Ny).Ho = HL
+            Pw(0, Ny).H = HL
             Set_StandardGWTboundary(Pw, 0, Ny, 5)
             For J = 0 To Ny
                 Pw(NX, J).ClosedFlow = False
