@@ -70,6 +70,7 @@ Partial Module MODwater
                 If d(j) < LL(3) And j <> Nc(0) And j <> Nc(1) And j <> Nc(2) Then Nc(3) = j : LL(3) = d(j)
             Next
             Dim f1 As Double, f2 As Double
+            If c < 0 Then Return U_Point
             ' First rule: the point lies on the segment between two of the four nodes.
             ' Collinearity is tested with slopes rounded to one decimal, and the value is
             ' interpolated along x.
@@ -153,18 +154,21 @@ Partial Module MODwater
                     ' Points at or above the water level keep their zero, as do points that
                     ' already hold a pressure.
                     If R.RL(i).yp(ii) < ZZ And R.RL(i).up(ii, MyN) = 0 Then
+                        Dim found1 As Boolean = False, found2 As Boolean = False
                         For j = ii To 0 Step -1
                             If R.RL(i).up(j, MyN) > 0 And R.RL(i).yp(j) <= ZZ Then
-                                y1 = R.RL(i).yp(j) : x1 = R.RL(i).xp(j) : u1 = R.RL(i).up(j, MyN)
+                                y1 = R.RL(i).yp(j) : x1 = R.RL(i).xp(j) : u1 = R.RL(i).up(j, MyN) : found1 = True
                                 Exit For
                             End If
                         Next
                         For j = ii To ny
                             If R.RL(i).up(j, MyN) > 0 And R.RL(i).yp(j) <= ZZ Then
-                                y2 = R.RL(i).yp(j) : x2 = R.RL(i).xp(j) : u2 = R.RL(i).up(j, MyN)
+                                y2 = R.RL(i).yp(j) : x2 = R.RL(i).xp(j) : u2 = R.RL(i).up(j, MyN) : found2 = True
                                 Exit For
                             End If
                         Next
+                        ' A point with a nonzero bound on one side only keeps its zero.
+                        If Not (found1 And found2) Then Continue For
                         ' Bounds at the same height lie on a level line, so the value is
                         ' interpolated along x instead of y.
                         If y1 <> y2 Then
@@ -277,7 +281,7 @@ Partial Module MODwater
                 c = s1.ToString
                 i = i + c.Length + 1
             Else
-                S(j).Water.UseLining = False
+                If j <= nStageMax Then S(j).Water.UseLining = False
             End If
             If MyVER >= 8.168 Then
                 s1 = GetTextToChar(e, i, cc, DIVS, True)
@@ -285,7 +289,7 @@ Partial Module MODwater
                 c = s1.ToString
                 i = i + c.Length + 1
             Else
-                S(j).Water.UpdatePressures = False
+                If j <= nStageMax Then S(j).Water.UpdatePressures = False
             End If
             If j <= nStageMax Then
                 ' Files older than 9.051 with no lining always update pressures.
@@ -326,7 +330,7 @@ Partial Module MODwater
                 c = s1.ToString
                 i = i + c.Length + 2
             Else
-                S(j).Water.ConstantHead = False
+                If j <= nStageMax Then S(j).Water.ConstantHead = False
             End If
             If MyVER >= 8.177 Then
                 s1 = GetTextToChar(e, i, cc, vbCrLf, True)
@@ -337,9 +341,10 @@ Partial Module MODwater
                 If j <= nStageMax Then S(j).Water.UsePorePressureLines = False
             End If
 
-            S(j).Water.IsTidal = False
+            If j <= nStageMax Then S(j).Water.IsTidal = False
             If MyVER >= 20.14 Then
-                S(j).Water.IsTidal = GetTextToCharNew(e, i, vbCrLf)
+                Dim bTidal As Boolean = GetTextToCharNew(e, i, vbCrLf)
+                If j <= nStageMax Then S(j).Water.IsTidal = bTidal
             End If
         Next
         If MyVER >= 11.15 Then
@@ -424,6 +429,9 @@ Partial Module MODwater
                 End If
             End If
         Catch ex As Exception
+            ST.FShydIsCalculated = False
+            ST.FShyd = -1
+            ST.FSupl = -1
         End Try
     End Sub
 
