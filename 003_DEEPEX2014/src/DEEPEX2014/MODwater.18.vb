@@ -248,7 +248,7 @@ Partial Module MODwater
             If YWall(2) > YWall(3) Then
                 If YWeir(3) > YWall(3) Then isPluggedLeftR = True
             Else
-                If YWall(3) < YWall(3) Then
+                If YWall(2) < YWall(3) Then
                     If YWeir(2) > YWall(2) Then isPluggedRightR = True
 
                 End If
@@ -371,7 +371,7 @@ errHandler:
             If YWall(2) > YWall(3) Then
                 If YWeir(3) > YWall(3) Then isPluggedLeftR = True
             Else
-                If YWall(3) < YWall(3) Then
+                If YWall(2) < YWall(3) Then
                     If YWeir(2) > YWall(2) Then isPluggedRightR = True
                 End If
             End If
@@ -402,6 +402,7 @@ errHandler:
         Dim iEnd, i, gamw As Integer
         Dim RuleGWT(3) As Integer
         Dim FS As Double = 1.25
+        iEnd = 1
 
         ' gamw is an Integer, so the unit weight is rounded, e.g. 9.81 becomes 10.
         gamw = CInt(DS.Staging(0).Water.g * DS.ProjectInfo.ConvG)
