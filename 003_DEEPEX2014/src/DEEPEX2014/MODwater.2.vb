@@ -50,6 +50,9 @@ Partial Module MODwater
         ' The label is offset 2 pixels down-right of the cross and rounded to RoundDig decimals.
         newText = CStr(Math.Round(MyVal, RoundDig))
         g.DrawString(newText, myFrb, Brush, X, Y)
+        myFrb.Dispose()
+        Brush.Dispose()
+        G_Pen.Dispose()
     End Sub
     ''' <summary>
     ''' Shades the head grid in MydH bands left of, under and right of the wall, then draws the
@@ -73,7 +76,7 @@ Partial Module MODwater
         ' a tolerance for the fallback searches.
         Dim dx As Double = myW.L / myW.Nd
         Dim dy As Double = dx
-        Dim MyWT As Double = DS.Staging(0).S(MyN).WallTopActive - DS.Staging(0).S(MyN).WallBottomActive
+        Dim MyWT As Double = DS.Staging(0).S(MyN).WallBottomActive
         Dim WOffset As Double = P3.WallSections(myW.MyWallIndex).GetPileOffsetBasedOnWallType()
         ' These sentinels stay put when no point is active. The minimum then ends above the
         ' maximum, N stays -1 and no band is drawn.
@@ -128,7 +131,7 @@ Partial Module MODwater
             Next
         End If
         For iy = 0 To j
-            ' yt is the row whose Y equals the active wall height. Both unit branches below apply
+            ' yt is the row whose Y equals the active wall bottom elevation. Both unit branches below apply
             ' the same ±dy test.
             If Pw(xt, iy).Y = MyWT Then yt = iy
         Next
