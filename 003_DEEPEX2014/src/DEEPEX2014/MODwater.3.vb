@@ -205,6 +205,9 @@ iexit1:
         myGBC.AddLine(XA, YA, XB, YB)
 
         g.FillPath(MyBrush, myGBC)
+        myGBC.Dispose()
+        myLine.Dispose()
+        MyBrush.Dispose()
 
 
     End Sub
@@ -296,9 +299,10 @@ iexit1:
                     '.......................................................................
                     Dim jj As Integer, kk As Integer
                     jj = j
-                    ' This reads column K + 1, so a matching node in the last column (K = p2)
-                    ' raises IndexOutOfRangeException.
+                    ' This reads column K + 1, so it is skipped for a matching node in the last
+                    ' column (K = p2).
                     kk = K + 1
+                    If K < p2 Then
                     xt = Xo + (Pw(jj, kk).X - x1) * d1 * xRatio : yt = Yo + (MyG.Ymax - Pw(jj, kk).Y) * yRatio 'find point location along screen
                     ' The neighbour's colour comes from the centre node's IsActive, not the
                     ' neighbour's own.
@@ -309,12 +313,16 @@ iexit1:
                     End If
                     g.DrawLine(myBesMonPen, xt - 1, yt - 3, xt + 1, yt + 3)
                     g.DrawLine(myBesMonPen, xt - 1, yt + 3, xt + 1, yt - 3)
+                    End If
 
 
                 End If
             Next
         Next
 
+        myFont.Dispose()
+        Brush1.Dispose()
+        myBesMonPen.Dispose()
 
     End Sub
     ''' <summary>
@@ -565,6 +573,9 @@ iexit1:
         End If
 
 
+        myFont.Dispose()
+        Brush1.Dispose()
+        myBesMonPen.Dispose()
         DrawGroundWaterGrid_RT_Wal_NODE = rtn
 
 
