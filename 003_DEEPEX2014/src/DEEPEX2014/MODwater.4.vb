@@ -149,12 +149,28 @@ Partial Module MODwater
         Dim ie3R As Integer = 0           'index of the node at the bottom of the local wall 
 
         If DS.UseRightWall = True Then
-            ' Second-wall faces are found by exact match only, and a face that matches nothing
-            ' keeps index 0.
+            ' Second-wall faces are found by exact match, and a face that matches nothing falls
+            ' back to the first node within dx, as for the first wall.
             For i = 0 To imax
                 If Math.Round(Pw(i, 0).X, 2) = Math.Round(DS.Staging(1).MyWall.X, 2) Then ie1R = i
                 If Math.Round(Pw(i, 0).X, 2) = Math.Round(DS.Staging(1).MyWall.X + DS.Staging(1).MyWall.W, 2) Then ie2R = i
             Next
+            If ie1R = 0 Then
+                For i = 0 To imax
+                    If Pw(i, 0).X >= (DS.Staging(1).MyWall.X - dx) And Pw(i, 0).X <= (DS.Staging(1).MyWall.X + dx) Then
+                        ie1R = i
+                        Exit For
+                    End If
+                Next
+            End If
+            If ie2R = 0 Then
+                For i = 0 To imax
+                    If Pw(i, 0).X >= (DS.Staging(1).MyWall.X + DS.Staging(1).MyWall.W - dx) And Pw(i, 0).X <= (DS.Staging(1).MyWall.X + DS.Staging(1).MyWall.W + dx) Then
+                        ie2R = i
+                        Exit For
+                    End If
+                Next
+            End If
             For j = 0 To jmax
                 ' Toe row of the second wall, with the same dx fallback as the first wall.
                 If Pw(ie1R, j).Y = DS.Staging(1).MyWall.Top - DS.Staging(1).MyWall.L Then ie3R = j
