@@ -424,6 +424,10 @@ Partial Module MODwater
             g.DrawString(myTitle, MyFont, myTextBrush, CSng(MyX - 5), CSng(MyY - 20))
         Catch ex As Exception
         End Try
+        MyPen.Dispose()
+        MySolidBrush.Dispose()
+        MyFont.Dispose()
+        myTextBrush.Dispose()
     End Sub
     Public Sub DrawShadeMeasureWithLowerLimit(ByRef g As Graphics, ByRef MyX As Integer, ByRef MyY As Integer,
                                            ByRef MyW As Integer, ByRef MyH As Integer, ByRef VAL1 As Double,
@@ -487,6 +491,10 @@ Partial Module MODwater
             g.DrawString(myTitle, MyFont, myTextBrush, CSng(MyX - 5), CSng(MyY - 20))
         Catch ex As Exception
         End Try
+        MyPen.Dispose()
+        MySolidBrush.Dispose()
+        MyFont.Dispose()
+        myTextBrush.Dispose()
     End Sub
     ''' <summary>
     ''' Fixed legend from 0 up to at most 1.4 in 0.1 steps, coloured by interpolatedColor. Example:
@@ -546,6 +554,9 @@ Partial Module MODwater
             g.DrawString(myTitle, MyFont, myTextBrush, CSng(MyX - 5), CSng(MyY - 20))
         Catch ex As Exception
         End Try
+        MyPen.Dispose()
+        MySolidBrush.Dispose()
+        myTextBrush.Dispose()
     End Sub
 
     ''' <summary>
