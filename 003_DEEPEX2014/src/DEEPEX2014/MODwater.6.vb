@@ -104,7 +104,7 @@ Partial Module MODwater
         nx = ny0 + 1 + nx2
         nyW = Int((MaxLevel - (Top_wall - Hw)) / (dy + DPLy))
         DyL = (MaxLevel - (Top_wall - Hw)) / nyW
-        ny = Int(Top_wall - Hw - GRF.Ymin) / (dy + DPLx)
+        ny = Int((Top_wall - Hw - GRF.Ymin) / (dy + DPLx))
         ty = (Top_wall - Hw - GRF.Ymin) / ny
         ny = nyW + 1 + ny
 
@@ -240,9 +240,10 @@ Partial Module MODwater
 
                 'delete values with same levels !!!...
                 For i = Elevv.Count - 1 To 1 Step -1
-                    For j = i - 1 To 1 Step -1
+                    For j = i - 1 To 0 Step -1
                         If Math.Round(Elevv(i), 3) = Math.Round(Elevv(j), 3) Then
                             Elevv.RemoveAt(i)
+                            Exit For
                         Else
                             If Elevv.Count <= 1 Then Exit For
                         End If
@@ -310,6 +311,7 @@ Partial Module MODwater
                     y = Y_Surface(MyN, Pw(i, j).X, MyST, MyW, P3, False)
                     If Pw(i, j).Y <= y Then
                         Dim ThisSoil As Soil = SoilAt_XYZ(MyN, Pw(i, j).X, Pw(i, j).Y, MyST, newBoring, MyW, MySoils, tempUserCode, False, DS, False, False, False, P3.Slabs, P3, 0)
+                        Pw(i, j).SoilType = ThisSoil.SoilType
                         Pw(i, j).kx = ThisSoil.Kx
                         Pw(i, j).ky = ThisSoil.Kz
                         Pw(i, j).nPoisson = ThisSoil.v
