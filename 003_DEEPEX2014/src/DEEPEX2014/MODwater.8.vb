@@ -111,7 +111,7 @@ Partial Module MODwater
                 ReDim dr(n), dX(n), dY(n), MyKx(n), MyKy(n), MyFr(n)
                 Pw(iX, jY).n = n
                 Pw(iX, jY).I(0) = iX + 1 : Pw(iX, jY).J(0) = jY
-                Pw(iX, jY).I(1) = iX + 1 : Pw(iX, jY).J(1) = jY
+                Pw(iX, jY).I(1) = iX - 1 : Pw(iX, jY).J(1) = jY
                 Pw(iX, jY).I(2) = iX : Pw(iX, jY).J(2) = jY + 1
                 For i = 0 To n
                     dX(i) = Math.Abs(Pw(iX, jY).X - Pw(Pw(iX, jY).I(i), Pw(iX, jY).J(i)).X)
