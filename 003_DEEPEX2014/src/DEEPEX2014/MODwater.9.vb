@@ -156,6 +156,7 @@ Partial Module MODwater
         Dim WSL, ZSL, VAF, ZSR, XL, XR As Double
         Dim YourWallThick As Double
         Dim yw1, yw2 As Double
+        Dim looseDone As Boolean = False
 
         WSL = GWT.Z 'third
         ZSL = GWT.Zexc
@@ -227,10 +228,11 @@ SearchZ1:
 
         ' If no row matches even within 0.25, n stays 0, the grid bands are skipped and only the
         ' standing-water and lining passes apply.
-        If n = 0 Then
+        If n = 0 And Not looseDone Then
             For k1 As Integer = 0 To k
                 If Pw(x1, k1).Y >= yw1 - VAF - 0.25 And Pw(x1, k1).Y <= yw1 - VAF + 0.25 Then
                     n = k1
+                    looseDone = True
                     ' After the loose match the exact search runs again. It only overwrites n on
                     ' an exact match, so otherwise the loose row is kept.
                     GoTo SearchZ1
