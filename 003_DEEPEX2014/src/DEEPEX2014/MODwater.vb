@@ -296,6 +296,7 @@ Partial Public Module MODwater
         Dim MyPen As New pen(Color.DimGray)
         Dim MyBrush As New SolidBrush(Color.LightBlue)
         Dim MyBrushQ As New SolidBrush(Color.Blue)
+        Try
         Dim ix As Integer
         Dim iy As Integer
         Dim ixp As Integer
@@ -424,7 +425,7 @@ Partial Public Module MODwater
             Else
                 ' Resets the dash set for a plugged left side, so it does not carry over to the
                 ' right line.
-                MyPen.DashStyle = Drawing2D.DashStyle.Solid
+                If Not ShowDashed Then MyPen.DashStyle = Drawing2D.DashStyle.Solid
             End If
 
             g.DrawLine(MyPen, j3, k3, j4, k4)
@@ -473,7 +474,7 @@ Partial Public Module MODwater
                         Else
                             DirectionRad = Math.PI / 2
                         End If
-                        DrawDeepEX2D.DrawWaveBetweenCoordinates(IsSurfaceCalculated, g, MyG, Xo, Yo, MyST, X3, X4, MyWT.Z, _
+                        DrawDeepEX2D.DrawWaveBetweenCoordinates(IsSurfaceCalculated, g, MyG, Xo, Yo, MyST, X3, X4, MyWT.Zexc, _
                                                                 IsRightSide, MyI, DirectionRad)
                     End If
                 End If
@@ -481,6 +482,11 @@ Partial Public Module MODwater
 
         End If
 
+        Finally
+            MyPen.Dispose()
+            MyBrush.Dispose()
+            MyBrushQ.Dispose()
+        End Try
     End Sub
 
     Sub DrawWaterMark(ByRef g As Graphics, ByVal MyX As Integer, ByVal MyY As Integer, ByRef ShowTransparentB As Boolean, ByRef TranLevel As Integer)
@@ -519,6 +525,9 @@ Partial Public Module MODwater
             j2 = CInt(MyX + Widthh / 2 - 3 * i)
             g.DrawLine(MyPen, j1, k1, j2, k1)
         Next
+        MyPath.Dispose()
+        MyPen.Dispose()
+        MyBrush.Dispose()
 
     End Sub
     Sub DrawWaterMark(ByRef g As Graphics, ByVal MyX As Integer, ByVal MyY As Integer, ByRef ShowTransparentB As Boolean, ByRef TranLevel As Integer, ByVal MyPen As System.Drawing.Pen, ByVal MyBrush As SolidBrush, ByRef MyWidth As Integer)
@@ -556,6 +565,7 @@ Partial Public Module MODwater
             j2 = CInt(MyX + Widthh / 2 - 3 * i)
             g.DrawLine(MyPen, j1, k1, j2, k1)
         Next
+        MyPath.Dispose()
 
     End Sub
     Sub DrawGroundWaterGrid(ByRef g As Graphics, ByRef Pw(,) As GroundWaterPoint, ByRef MyG As GraphSetting, MyI As MODprojectInfo.ProjectInformation, ByVal Xo As Integer, ByVal Yo As Integer)
@@ -676,6 +686,10 @@ Partial Public Module MODwater
 
             Next
         End With
+        PrintF.Dispose()
+        MyPen.Dispose()
+        MYPENW.Dispose()
+        MyBrush.Dispose()
 
     End Sub
 
