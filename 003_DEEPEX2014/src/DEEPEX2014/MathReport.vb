@@ -55,10 +55,10 @@ Module MathReport
                 mathRow.getWidth()
                 mathRow.getHeight()
                 Dim tmp As New Bitmap(mathRow.w + 50, mathRow.h + 20)
-                ' The image is added before rendering because renderMath finds its target as
-                ' mathImg(a), by index.
+                ' The image is added before rendering because renderMath finds its target by
+                ' index, as the last entry of mathImg.
                 mathImg.Add(tmp)
-                renderMath(a)
+                renderMath(mathImg.Count - 1)
             Catch ex As Exception
                 ' A bad equation is reported and skipped, and the rest of the list is still
                 ' rendered.
@@ -116,7 +116,7 @@ Module MathReport
                 mathRow.getHeight()
                 Dim tmp As New Bitmap(mathRow.w + 50, mathRow.h + 20)
                 myMathImg.Add(tmp)
-                renderMath(a, mathRow, myMathImg)
+                renderMath(myMathImg.Count - 1, mathRow, myMathImg)
             Catch ex As Exception
                 MsgBox(ex.ToString & vbCrLf & myMathXML(a), MsgBoxStyle.OkOnly, "Error: Error writing math equation " & a)
             End Try
@@ -250,6 +250,7 @@ Module MathReport
                 grp.FillRectangle(Brushes.Black, frac.middle.X, frac.middle.Y, frac.w, 2)
             End If
         Next
+        grp.Dispose()
 
     End Sub
     Public Sub renderMath(indx As Integer, ByRef MyMathRow As mRow, ByRef MyMathImg As List(Of Image))
@@ -283,6 +284,7 @@ Module MathReport
                 grp.FillRectangle(Brushes.Black, frac.middle.X, frac.middle.Y, frac.w, 2)
             End If
         Next
+        grp.Dispose()
 
     End Sub
     Public Sub renderMath(ByRef MyMathRow As mRow, ByRef MyMathImg As Image)
@@ -316,6 +318,7 @@ Module MathReport
                 grp.FillRectangle(Brushes.Black, frac.middle.X, frac.middle.Y, frac.w, 2)
             End If
         Next
+        grp.Dispose()
 
     End Sub
     ''#################################################################################
