@@ -31,10 +31,10 @@ Public Class MeshFieldedge
         outputfile.WriteLine("Field[" & 2 * (id - 1) + 2 & "] = Threshold;")
         outputfile.WriteLine("Field[" & 2 * (id - 1) + 2 & "].IField = " & 2 * (id - 1) + 1 & ";")
         ' Size is LcMin within DistMin, LcMax beyond DistMax.
-        outputfile.WriteLine("Field[" & 2 * (id - 1) + 2 & "].LcMin = " & meshNear & ";")
-        outputfile.WriteLine("Field[" & 2 * (id - 1) + 2 & "].LcMax = " & meshFar & ";")
-        outputfile.WriteLine("Field[" & 2 * (id - 1) + 2 & "].DistMin = " & Lnear & ";")
-        outputfile.WriteLine("Field[" & 2 * (id - 1) + 2 & "].DistMax = " & Lfar & ";")
+        outputfile.WriteLine("Field[" & 2 * (id - 1) + 2 & "].LcMin = " & meshNear.ToString(System.Globalization.CultureInfo.InvariantCulture) & ";")
+        outputfile.WriteLine("Field[" & 2 * (id - 1) + 2 & "].LcMax = " & meshFar.ToString(System.Globalization.CultureInfo.InvariantCulture) & ";")
+        outputfile.WriteLine("Field[" & 2 * (id - 1) + 2 & "].DistMin = " & Lnear.ToString(System.Globalization.CultureInfo.InvariantCulture) & ";")
+        outputfile.WriteLine("Field[" & 2 * (id - 1) + 2 & "].DistMax = " & Lfar.ToString(System.Globalization.CultureInfo.InvariantCulture) & ";")
     End Sub
 End Class
 End Namespace
