@@ -46,10 +46,10 @@ Friend Class MeshProperties
             userdefinedmesh = Me.CHK_userdefinedmesh.Checked
             HS_Model = Me.CBX_HS_MODEL.SelectedIndex
             ImposeKo = CHK_KoImposed.Checked
-            soilDX = Me.TXT_soilsize.Text
-            wallN = Me.TXT_Nwallseg.Text
-            supportN = Me.TXT_Nsupportseg.Text
-            minC = CDbl(Me.TXT_minC.Text)
+            If IsNumeric(Me.TXT_soilsize.Text) Then soilDX = CDbl(Me.TXT_soilsize.Text)
+            If IsNumeric(Me.TXT_Nwallseg.Text) Then wallN = CDbl(Me.TXT_Nwallseg.Text)
+            If IsNumeric(Me.TXT_Nsupportseg.Text) Then supportN = CDbl(Me.TXT_Nsupportseg.Text)
+            If IsNumeric(Me.TXT_minC.Text) Then minC = CDbl(Me.TXT_minC.Text)
             UseMinC = CHK_UseMinC.Checked
         End If
     End Sub
@@ -76,6 +76,7 @@ Friend Class MeshProperties
     Private Sub TXT_DX_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles TXT_soilsize.Validating
 
         Try
+            ErrorProvider1.SetError(sender, "")
             Dim str As String = sender.text
             ' Blank input becomes "Default" instead of raising an error.
             If str = "" Or str = "Default" Then
