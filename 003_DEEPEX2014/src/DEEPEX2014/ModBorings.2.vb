@@ -125,12 +125,12 @@ Partial Module ModBorings
             ' Removing the only point leaves PT as Nothing rather than an empty array. Draw checks
             ' for Nothing.
             If K = 0 And iIns = 0 Then
-                Me.PT = Nothing
+                SL.PT = Nothing
             Else
                 For i = iIns To K - 1
                     SL.PT(i) = SL.PT(i + 1) 'set this equal to the next point, moving all the points back by one
                 Next i
-                ReDim Preserve Me.PT(K - 1)
+                ReDim Preserve SL.PT(K - 1)
             End If
 L0:
         End Sub
@@ -168,6 +168,7 @@ L0:
             Next i
             g.DrawPath(MyPen, MyGRP)
 L0:
+            If MyGRP IsNot Nothing Then MyGRP.Dispose()
 
         End Sub
 
@@ -194,6 +195,7 @@ L0:
             ' Widening turns the line into a 2-pixel band, so the region can be hit-tested near
             ' the line.
             DP.GRP.Widen(p1)
+            p1.Dispose()
             DP.GRP.CloseFigure()
             Try
                 For i = 0 To U
