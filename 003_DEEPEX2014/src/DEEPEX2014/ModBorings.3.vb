@@ -52,7 +52,7 @@ Namespace DEEPEX2014
                     Call GeneratePolygonAndBottomEL(XbottomELList, YbottomELList, XP, YP, BottomEL)
                     UseBoringIndex = DS.LayerLines(0).ReturnMyIndex(DS.LayerLines(0), MyN)
                     kkb = UseBoringIndex
-                    BrushNew = New System.Drawing.SolidBrush(MySoils(kkb).Color)
+                    BrushNew.Color = MySoils(kkb).Color
                     ' Color.FromArgb takes an alpha of 0 to 255 (0 is fully transparent), so a
                     ' TranLevel outside that range throws.
                     If ShowTransparentB Then BrushNew.Color = Color.FromArgb(TranLevel, BrushNew.Color.R, BrushNew.Color.G, BrushNew.Color.B)
@@ -93,6 +93,7 @@ Namespace DEEPEX2014
                         If DS.Staging(0).MyWall.UseRT_Wall Then
                             Dim ZImax As Double
                             Dim YY() As Double, ups As Integer
+                            ReDim Preserve XListValues(0 To 1)
 
 
                             ZImax = DS.Staging(0).S(MyN).SurfaceR(0).Y + 0.00001
@@ -179,7 +180,7 @@ Namespace DEEPEX2014
                             ' it down to the next line.
                             Call GenerateRegionPolygon(DS.LayerLines(Sk), DS.LayerLines(Sk + 1), XbottomELList, YbottomELList, XP, YP, XListValues)
                             kkb = DS.LayerLines(0).ReturnMyIndex(DS.LayerLines(Sk), MyN)
-                            BrushNew = New System.Drawing.SolidBrush(MySoils(kkb).Color)
+                            BrushNew.Color = MySoils(kkb).Color
                             If ShowTransparentB Then BrushNew.Color = Color.FromArgb(TranLevel, BrushNew.Color.R, BrushNew.Color.G, BrushNew.Color.B)
                             Call FillRegion(g, BrushNew, XP, YP, MyG, Xo, Zo)
                         Next
@@ -189,11 +190,13 @@ Namespace DEEPEX2014
 
                     Call GenerateRegionPolygonOneLineWithEL(DS.LayerLines(DS.LayerLines.Count - 1), BottomEL, XbottomELList, YbottomELList, XP, YP, XListValues)
                     kkb = DS.LayerLines(0).ReturnMyIndex(DS.LayerLines(DS.LayerLines.Count - 1), MyN)
-                    BrushNew = New System.Drawing.SolidBrush(MySoils(kkb).Color)
+                    BrushNew.Color = MySoils(kkb).Color
                     If ShowTransparentB Then BrushNew.Color = Color.FromArgb(TranLevel, BrushNew.Color.R, BrushNew.Color.G, BrushNew.Color.B)
                     Call FillRegion(g, BrushNew, XP, YP, MyG, Xo, Zo)
 
                 End If
+
+                BrushNew.Dispose()
 
             End Sub
 
@@ -226,6 +229,7 @@ Namespace DEEPEX2014
                 mypath.CloseFigure()
 
                 g.FillPath(MyBrush, mypath)
+                mypath.Dispose()
 
 
             End Sub
