@@ -189,8 +189,8 @@ Partial Module ModBorings
                 ' TL = 4 decimals on both X and Y.
                 If Math.Round(PTint(N).X, TL) = Math.Round(PT(Iint(N)).X, TL) And Math.Round(PTint(N).Y, TL) = Math.Round(PT(Iint(N)).Y, TL) Then
                     'Intersection point is already a pavement point
-                    For i = N - 1 To 0 Step -1
-                        ' Points are removed from index N - 1 down to 0, so each removal leaves
+                    For i = Iint(N) - 1 To 0 Step -1
+                        ' Points are removed from index Iint(N) - 1 down to 0, so each removal leaves
                         ' the lower indices still to be removed in place. PT, DXi and DYi lose the
                         ' same indices so they stay aligned.
                         RemovePoint(Me, i)
@@ -200,15 +200,14 @@ Partial Module ModBorings
                 Else
                     ''Intersection point is not a pavement layer point
                     If Iint(N) < PT.GetUpperBound(0) Then
-                        ' Math.Max keeps M at 0 when the crossing lies on the first segment. For
-                        ' example, Iint(N) = 5 gives M = 4, and PT(4) becomes the crossing. K = 2
-                        ' then removes points 2, 1 and 0, so the old point 3 is followed by the
-                        ' crossing.
-                        Dim M As Integer = Math.Max(Iint(N) - 1, 0)
+                        ' M is the start of the segment that holds the crossing. For example,
+                        ' Iint(N) = 5 gives M = 5, and PT(5) becomes the crossing. K = 4 then
+                        ' removes points 4 down to 0, so the crossing becomes the first point.
+                        Dim M As Integer = Iint(N)
 
                         PT(M).X = PTint(N).X
                         PT(M).Y = PTint(N).Y
-                        K = M - 2
+                        K = M - 1
                         '------remove all internal points before M
                         If K >= 0 Then
                             For i = K To 0 Step -1
