@@ -23,6 +23,7 @@ Partial Module ModBorings
                 DXFimporter = New sgXCVlib.dxfImport
                 Dim import_dxf = DXFimporter.importDxfFile(FN)
                 Dim MyLayers = DXFimporter.getLayers
+                If Not HasLineLayer(MyLayers) Then Exit Sub
 
                 ' Walls, stages, loads and links are reset so that nothing from the previous
                 ' section survives the import.
@@ -63,6 +64,14 @@ Partial Module ModBorings
                 Dim NumberOfLines As Integer = DXFimporter.countPolylinesInLayer("layer_1")
             End If
         End Sub
+
+        Private Function HasLineLayer(ByVal MyLayers() As String) As Boolean
+            If MyLayers Is Nothing Then Return False
+            For i As Integer = 1 To MyLayers.GetUpperBound(0)
+                If MyLayers(i).ToUpper = "SURFACE" OrElse MyLayers(i).ToUpper.StartsWith("LAYER_") Then Return True
+            Next i
+            Return False
+        End Function
 
         ''' <summary>
         ''' Builds DS.LayerLines with SURFACE or LAYER_0 first, then the other LAYER_ layers in list
@@ -129,7 +138,7 @@ Partial Module ModBorings
                             DS.LayerLines(LineIdx).ReverseIfRequired()
                         Catch ex As Exception
                             LineIdx += -1
-                            If LineIdx > 0 Then
+                            If LineIdx >= 0 Then
                                 Do Until DS.LayerLines.Count - 1 >= LineIdx
                                     DS.LayerLines.Add(New SurfaceLine)
                                 Loop
@@ -184,7 +193,7 @@ Partial Module ModBorings
                             DS.Staging(0).S(0).Water.CustomSurface.Copy(DS.Staging(0).S(0).Water.CustomSurface, DS.Staging(0).S(S_ind).Water.CustomSurface)
                             DS.Staging(0).S(S_ind).Water.CustomSurface.MyName = "Water stage " & S_ind
                             DS.Staging(0).S(S_ind).Water.UseCustomSurface = True
-                            DS.Staging(0).S(S_ind).Water.CustomSurface.Index = Math.Min(i, N)
+                            DS.Staging(0).S(S_ind).Water.CustomSurface.Index = 0
                         Next S_ind
 
                     End If
