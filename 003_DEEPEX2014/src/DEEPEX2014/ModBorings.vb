@@ -58,11 +58,11 @@ L0:
             Next
             start = Nleft + 1
             For i = start To Nleft + 1 + Nright
-                PT(i).X = DS.Staging(1).S(MyN).SurfaceL(i - start).X
+                PT(i).X = DS.Staging(0).S(MyN).SurfaceR(i - start).X
                 PT(i).Y = NewEL
             Next
-            If NRstage2 > 0 Then
-                start = Nright + Nleft + 1
+            If DS.UseRightWall = True Then
+                start = Nright + Nleft + 1 + 1
                 For i = start To N
                     PT(i).X = DS.Staging(1).S(MyN).SurfaceR(i - start).X
                     PT(i).Y = NewEL
@@ -105,7 +105,7 @@ L0:
                 MEL.PT(i).X = DS.Staging(0).S(MyN).SurfaceR(i - start).X
                 MEL.PT(i).Y = NewEL
             Next
-            If NRstage2 > 0 Then
+            If DS.UseRightWall = True Then
                 ' The stage-1 right points follow straight after the last stage-0 right point.
                 start = Nright + Nleft + 1 + 1
                 For i = start To N
@@ -201,11 +201,11 @@ L0:
             Next
             start = Nleft + 1
             For i = start To Nleft + 1 + Nright
-                PT(i).X = DS.Staging(1).S(MyN).SurfaceL(i - start).X
+                PT(i).X = DS.Staging(0).S(MyN).SurfaceR(i - start).X
                 PT(i).Y = Zin2
             Next
-            If NRstage2 > 0 Then
-                start = Nright + Nleft + 1
+            If DS.UseRightWall = True Then
+                start = Nright + Nleft + 1 + 1
                 For i = start To N
                     PT(i).X = DS.Staging(1).S(MyN).SurfaceR(i - start).X
                     PT(i).Y = ELin
@@ -300,9 +300,9 @@ L0:
             If tan < 0 Then
                 DetectRight = False
             End If
-            PT(0).X = Xbase
-            PT(0).Y = Zbase
-            DetectionPossible = MOD_Stages.Find_Line_SurfaceIntersectionFromPoint(PT(0).X, PT(0).Y, tan, PT(1).X, PT(1).Y, Xground, Zground, DetectRight, 0, 0)
+            MEL.PT(0).X = Xbase
+            MEL.PT(0).Y = Zbase
+            DetectionPossible = MOD_Stages.Find_Line_SurfaceIntersectionFromPoint(MEL.PT(0).X, MEL.PT(0).Y, tan, MEL.PT(1).X, MEL.PT(1).Y, Xground, Zground, DetectRight, 0, 0)
             If DetectionPossible = True Then
                 MEL.ReverseIfRequired()
             End If
@@ -405,7 +405,7 @@ startup:
             End If
             P3.Borings(b).MyLayers(1).EL = MyEL 'Readjust the ground surface level.
             'Need to adjust K0 if the OCR is changed. 
-            For c = 1 To P3.Borings(b).Nlayers() - 1
+            For c = 1 To P3.Borings(b).Nlayers()
                 ' Soil properties may differ after reindexing, so Ko = KoNC * OCR ^ nOCR is
                 ' recomputed. Example: KoNC 0.5, OCR 2 and nOCR 0.5 give about 0.707.
                 P3.Borings(b).MyLayers(c).Ko = P3.Soils(P3.Borings(b).MyLayers(c).LayerIndx).KoNC * Math.Pow(P3.Borings(b).MyLayers(c).OCR, P3.Soils(P3.Borings(b).MyLayers(c).LayerIndx).nOCR)
@@ -455,6 +455,11 @@ startup:
                         j2 = i
                     End If
                 Next
+                j += 1
+                ReDim Preserve MyS.Px(j)
+                ReDim Preserve MyS.Pz(j)
+                MyS.Px(j) = MyI.Right
+                MyS.Pz(j) = BC.Item(Math.Max(j2, 1)).MyLayers.Item(1).EL
             End If
         Catch ex As Exception
 
