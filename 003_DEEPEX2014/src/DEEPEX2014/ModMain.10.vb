@@ -99,6 +99,10 @@ Partial Module ModMain
             Case 4
                 If LangNumber <> 1 Then TEMPSTRING = "Water User: " Else TEMPSTRING = "Utente: "
                 s1 = s1 + 4
+            Case 5
+                TEMPSTRING = "Balanced"
+            Case 6
+                TEMPSTRING = "Balanced + wall thick"
         End Select
 
         ' ZL is Water.Z and ZR is Water.Zexc, each rounded to 2 decimals. For example, -3.456 is
