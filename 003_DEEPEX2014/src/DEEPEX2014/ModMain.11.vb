@@ -554,7 +554,7 @@ err_:
             Case > 2
                 ' UnitConvert is indexed by unit system minus one, so index 1 is unit system 2,
                 ' where the result is 101. Unit systems below 1 fall through and return 0.
-                GetAtmosphericPressure = 101 * UnitConvert(1).S / UnitConvert(MOD_3D_Project.Project3D.GeneralInfo.UnitSystem - 1).S
+                GetAtmosphericPressure = 101 * UnitConvert(1).S / UnitConvert(MyI.UnitSystem - 1).S
         End Select
 
     End Function
