@@ -210,12 +210,12 @@ Partial Module ModMain
         Dim m As Double
 
         ' This is linear interpolation over points sorted by X. For points (0,10) and (10,5) with
-        ' X=4, the result is 10 - 0.5*4 = 8. An X left of the first point or right of the last
-        ' returns the first point's Y.
+        ' X=4, the result is 10 - 0.5*4 = 8. An X left of the first point returns the first
+        ' point's Y, and an X right of the last returns the last point's Y.
         SurfaceElevationAtX = MySL(0).Y
         Dim N As Integer = MySL.GetUpperBound(0)
         ' The last point needs its own test because each interval excludes its upper end.
-        If MyX = MySL(N).X Then
+        If MyX >= MySL(N).X Then
             SurfaceElevationAtX = MySL(N).Y
 
         Else
