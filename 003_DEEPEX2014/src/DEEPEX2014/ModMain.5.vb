@@ -442,20 +442,20 @@ Partial Module ModMain
         If UseCustomLineMode = False Then
             If DS.SoilZones.Count = 0 Then  'We will assume for the time being that the suPost is not in a soilzone while the rest is
                 POS = LayerAt_XYZ_BASE(MyN, X, Z, MyST, MyB, MyW, P3, True) 'z=0
-                POS = MyB.MyLayers(POS).LayerIndx
+                If POS >= 0 Then POS = MyB.MyLayers(POS).LayerIndx
             Else    'different strategy in this case
                 Dim MyB_A As New Boring(False, False)   'False=m integration switch, false=no point removal
                 MyB.CopyTo(MyB_A, False, False)   'copy must always be done because adjust changes some values
                 SoilZone.AdjustBoringForZones(MyB_A, MyN, X, Soils, DS.SoilZones)   'we should remind that the so called soilzones are the reference soil levels because it may happen that a soil is not present at all in the boring
                 POS = LayerAt_XYZ_BASE(MyN, X, Z, MyST, MyB_A, MyW, P3, True) 'z=0
-                POS = MyB_A.MyLayers(POS).LayerIndx
+                If POS >= 0 Then POS = MyB_A.MyLayers(POS).LayerIndx
             End If
         Else    'this is to be used when there are multiple walls or multiple stages and it is intended to adapt to an average soil layer. This is NOT the most rigourous, but allows to avoid defining irregular boreholes. It may also cause missing Su calculations in some cases
             Dim MyB_A As New Boring(False, False)
             DS.LayerLines(0).GenerateEquivalentBoringAtX(MyN, X, DS, MyB_A, Soils, P3)
             If DS.SoilZones.Count > 0 Then SoilZone.AdjustBoringForZones(MyB_A, MyN, X, Soils, DS.SoilZones)
             POS = LayerAt_XYZ_BASE(MyN, X, Z, MyST, MyB_A, MyW, P3, True) 'z=0
-            POS = MyB_A.MyLayers(POS).LayerIndx
+            If POS >= 0 Then POS = MyB_A.MyLayers(POS).LayerIndx
         End If
         Return POS
     End Function
