@@ -360,6 +360,7 @@ Partial Module ModMain
 
 
 L0:
+        If MyP IsNot Nothing Then MyP.Dispose()
 
 
     End Sub
@@ -508,9 +509,9 @@ L0:
 
 
             If MySoils(MyB.MyLayers(L).LayerIndx).SoilType = 1 Then
-                ' The cohesion factor is chosen by the undrained mode of stage 0 (S(0)), while the
-                ' strengths above were chosen with stage MyN's mode.
-                Select Case DS.Staging(0).S(0).UndrainedAnalysis
+                ' The cohesion factor is chosen by the undrained mode of stage MyN (S(MyN)), the
+                ' same mode that chose the strengths above.
+                Select Case DS.Staging(0).S(MyN).UndrainedAnalysis
                     Case 0
                         LF_FR = LF_c
                     Case 1
