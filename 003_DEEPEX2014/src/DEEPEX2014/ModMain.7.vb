@@ -20,6 +20,7 @@ Partial Module ModMain
         Dim Coh_Code As Double
         Dim ReturnVal As New MODsoils.Soil
         Dim UseDrained As Boolean
+        MySLindex = ModBorings.LayerIndexAtEL(MyB, z)
         ReturnVal.c = 0
         ReturnVal.FR = 0
         ReturnVal.gd = 0
@@ -303,6 +304,8 @@ Partial Module ModMain
                 MyVAL.FRpeak = Math.Atan(Math.Tan(MyVAL.FRpeak * Math.PI / 180) / Fr_Code) * 180 / Math.PI
             Else
                 Coh_Code = C_Code
+                MyVAL.FRcv = Math.Atan(Math.Tan(MyVAL.FR * Math.PI / 180) / Fr_Code) * 180 / Math.PI
+                MyVAL.FRpeak = Math.Atan(Math.Tan(MyVAL.FR * Math.PI / 180) / Fr_Code) * 180 / Math.PI
             End If
             If (MyVAL.SoilType = 1 And MyST.UndrainedAnalysis = 3) Then Fr_Code = Su_Code
             MyVAL.FR = Math.Atan(Math.Tan(MyVAL.FR * Math.PI / 180) / Fr_Code) * 180 / Math.PI
@@ -311,6 +314,7 @@ Partial Module ModMain
 
 2:
         If (UseRadians = True) Then
+            MyVAL.FRu *= 0.017453292519943295
             MyVAL.FR *= 0.017453292519943295
             MyVAL.FRcv *= 0.017453292519943295
             MyVAL.FRpeak *= 0.017453292519943295
@@ -356,6 +360,10 @@ Partial Module ModMain
         Dim Temp_C_Code As Double
         Dim Temp_Coh_Code As Double
         If (MyST.UndrainedAnalysis = 0) Then Return ReturnVAL
+        Layer = 1
+        For i As Integer = 1 To MyB.Nlayers
+            If (Z < MyB.MyLayers(i).EL) Then Layer = i
+        Next
         Dim CurrentN_ = 0
         ' Unless Su is updated at every stage, effective stress comes from stage 0, so excavation
         ' in later stages does not lower Su.
