@@ -288,7 +288,7 @@ Partial Module ModMain
                 S.Q(I).qZ1 = Math.Round(S.Q(I).qZ1, U.rS)
                 ' The Q array is indexed 0 to StagesN inclusive, so it must hold at least
                 ' GetNumberOfStages() + 1 entries or this loop throws.
-                S.Q(I).qZ1 = Math.Round(S.Qz(1, I), U.rS)
+                S.Q(I).qZ2 = Math.Round(S.Q(I).qZ2, U.rS)
                 S.Q(I).Z1 = Math.Round(S.Q(I).Z1, U.rL)
                 S.Q(I).Z2 = Math.Round(S.Q(I).Z2, U.rL)
             Next
