@@ -229,7 +229,7 @@ Partial Module MOD_RC_Slab
             If L Is Nothing Then Return -1
             If L.Count = 0 Then Return -1
             For i = 0 To L.Count - 1
-                If NodesMatchPlan(L(i), n, True) Then Return i
+                If NodesMatchPlan(L(i), n, DoRound) Then Return i
             Next
             Return -1
 
