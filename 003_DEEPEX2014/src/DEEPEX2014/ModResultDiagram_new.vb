@@ -163,9 +163,9 @@ Module ModResultDiagram_new
                             E(i) = MyW.RES.EL(kk)
                         Next i
 
-                        ' Every single-series case takes its legend title from dSeries(0),
-                        ' whichever j is being drawn.
-                        Dim GC As New GraphCurve(dSeries(0).Title, Color.DarkViolet, EL, E)
+                        ' Every single-series case takes its legend title from dSeries(j),
+                        ' the entry of the graph being drawn.
+                        Dim GC As New GraphCurve(dSeries(j).Title, Color.DarkViolet, EL, E)
                         graph.addCurve(GC)
                         graph.XAxisTitle = ""
                         graph.YAxisTitle = GR1.Ytitle
@@ -184,7 +184,7 @@ Module ModResultDiagram_new
                             VY(i + 1) = MyW.RES.EL(kk)
                         Next i
 
-                        Dim GC As New GraphCurve(dSeries(0).Title, Color.DarkViolet, VX, VY)
+                        Dim GC As New GraphCurve(dSeries(j).Title, Color.DarkViolet, VX, VY)
                         graph.addCurve(GC)
                         graph.XAxisTitle = ""
                         graph.YAxisTitle = GR1.Ytitle
@@ -198,7 +198,7 @@ Module ModResultDiagram_new
                             DY(i) = MyW.RES.EL(kk)
                         Next i
 
-                        Dim GC As New GraphCurve(dSeries(0).Title, Color.DarkViolet, DX, DY)
+                        Dim GC As New GraphCurve(dSeries(j).Title, Color.DarkViolet, DX, DY)
                         graph.addCurve(GC)
                         graph.XAxisTitle = ""
                         graph.YAxisTitle = GR1.Ytitle
@@ -226,6 +226,9 @@ Module ModResultDiagram_new
 
         Catch ex As Exception
 
+        Finally
+            If GR1.XaxisPen IsNot Nothing Then GR1.XaxisPen.Dispose()
+            If GR1.YaxisPen IsNot Nothing Then GR1.YaxisPen.Dispose()
         End Try
 
     End Sub
@@ -364,8 +367,8 @@ Module ModResultDiagram_new
                             GR1.MajorGridY = 1
                             GR1.MinorGridY = 0.25
                             If RLimit > 10 Then
-                                GR1.MajorGridX = 5
-                                GR1.MinorGridX = 1
+                                GR1.MajorGridY = 5
+                                GR1.MinorGridY = 1
                             End If
 
 
