@@ -777,7 +777,7 @@ Namespace DEEPEX2014
                             End If
                         End If
 
-                        If unt.Description <> "" Then
+                        If unt.Description <> "" AndAlso (unt.StartDepth >= StartDepth OrElse i = LastIndex OrElse s(SortedItems(i + 1)).StartDepth > StartDepth) Then
                             TheNext = DrawTextRect(g, unt.Description, xDr, wDr, TheNext, c.MyFont, Brushes.Black, c, unt)
                             yNext = TheNext + DescRecFontHeight
                         End If
@@ -975,10 +975,12 @@ Namespace DEEPEX2014
                         Dim myTextureBrush As TextureBrush = MOD_GeologicalUnit.HatchPatternStorage.GetTextureBrushFromPattern(s.MaterialHatchTag, s.ForeColor, s.BackColor, 1)
                         g.FillRectangle(myTextureBrush, rect)
                         g.DrawRectangle(Pens.Black, rect)
+                        myTextureBrush.Dispose()
                     Else
                         Dim MyB = New SolidBrush(s.BackColor)
                         g.FillRectangle(MyB, rect)
                         g.DrawRectangle(Pens.Black, rect)
+                        MyB.Dispose()
                     End If
                 End If
 
@@ -1504,7 +1506,7 @@ Namespace DEEPEX2014
                 Dim DrawArrowX As Integer
                 For Each p2 As PiezometerSeg In p.Segs
                     DrawArrowX = PiezometerSegmentArrowX(g, p2, c, xC, yo, hStart, StartDepth, EndDepth)
-                    DrawPiezometerNoteWithArrow(g, p2, c, xC, yo, hStart, StartDepth, EndDepth, yo, ArrowLength, DrawArrowX, t)
+                    DrawPiezometerNoteWithArrow(g, p2, c, xC, yo, hStart, StartDepth, EndDepth, ReturnPageNumber(CInt(StartDepth), t.DepthInc), ArrowLength, DrawArrowX, t)
                 Next
             End Sub
             ''' <summary>
@@ -1630,7 +1632,7 @@ Namespace DEEPEX2014
                         PTs(0).Y = s1
                         PTs(1).X = PTs(0).X + Wdraw
                         PTs(1).Y = PTs(0).Y
-                        PTs(2).X = xC + ArrLNlong / 2 - Wdraw / 2
+                        PTs(2).X = xC + ArrLNlong / 2 - Wdraw / 2 + Offst
                         PTs(2).Y = s1 + Wdraw
                         Dim myPenSegment As New Pen(Color.Black, 1)
                         Dim Fillrect3 As New SolidBrush(Color.Black)
@@ -2017,7 +2019,7 @@ Namespace DEEPEX2014
                         Dim m As Double = SL
                         m = Math.Max(m, ax.ValMin)
                         m = Math.Min(m, ax.ValMax)
-                        Dim xRad As Integer = xC + m * PixValunit
+                        Dim xRad As Integer = xC + (m - ax.ValMin) * PixValunit
                         DrawSimpleMarkGR(g, xRad, yrad, 10, False, 10, Color.Black, Color.Black, grp)
                         Dim MyBVI As New BoreholeViewItem
                         MyBVI.ItemType = 4
@@ -2033,7 +2035,7 @@ Namespace DEEPEX2014
                         Dim m As Double = LL
                         m = Math.Max(m, ax.ValMin)
                         m = Math.Min(m, ax.ValMax)
-                        Dim xRad As Integer = xC + m * PixValunit
+                        Dim xRad As Integer = xC + (m - ax.ValMin) * PixValunit
                         DrawSimpleMarkGR(g, xRad, yrad, 10, False, 10, Color.Black, Color.Black, grp)
                         LastRightX = xRad
                         Found2nd = True
@@ -2052,7 +2054,7 @@ Namespace DEEPEX2014
                         Dim m As Double = PI
                         m = Math.Max(m, ax.ValMin)
                         m = Math.Min(m, ax.ValMax)
-                        Dim xRad As Integer = xC + m * PixValunit
+                        Dim xRad As Integer = xC + (m - ax.ValMin) * PixValunit
                         DrawSimpleMarkGR(g, xRad, yrad, ax.MarkerStyle, ax.UseBackColor, ax.MarkerSize, ax.BackColor, ax.FrontColor, grp)
                         Dim MyBVI As New BoreholeViewItem
                         MyBVI.ItemType = 4
@@ -2227,6 +2229,8 @@ Namespace DEEPEX2014
                         g.FillPie(InFillBrush, x1 - RadOutter, y1 - RadOutter, Rad, Rad, 90, 90)
                         g.FillPie(OutFillBrush, x1 - RadOutter, y1 - RadOutter, Rad, Rad, 180, 90)
                         g.FillPie(InFillBrush, x1 - RadOutter, y1 - RadOutter, Rad, Rad, 270, 90)
+                        OutFillBrush.Dispose()
+                        InFillBrush.Dispose()
 
                         g.DrawLine(MyPen, x1 - RadLine, y1, x1 + RadLine, y1)
                         g.DrawLine(MyPen, x1, y1 - RadLine, x1, y1 + RadLine)
@@ -2242,7 +2246,7 @@ Namespace DEEPEX2014
                         Dim RadLine As Integer = Math.Max(Rad * 1.25, Rad + 1)
                         g.DrawLine(MyPen, x1 - RadLine, y1, x1 + RadLine, y1)
                         g.DrawLine(MyPen, x1, y1 - RadLine, x1, y1 + RadLine)
-                        g.DrawEllipse(MyPen, x1 - RadOutter, y1 - RadOutter, Rad, Rad)
+                        g.DrawEllipse(MyPen, x1 - RadOutter, y1 - RadOutter, S, S)
                         grp.AddEllipse(x1 - RadOutter, y1 - RadOutter, S, S)
                     Case 8
                         x1 = Xo
@@ -2276,6 +2280,8 @@ Namespace DEEPEX2014
                         g.FillPie(InFillBrush, x1 - RadOutter, y1 - RadOutter, Rad, Rad, 135, 90)
                         g.FillPie(OutFillBrush, x1 - RadOutter, y1 - RadOutter, Rad, Rad, 225, 90)
                         g.FillPie(InFillBrush, x1 - RadOutter, y1 - RadOutter, Rad, Rad, 315, 90)
+                        OutFillBrush.Dispose()
+                        InFillBrush.Dispose()
 
                         g.DrawLine(MyPen, x1 - RadLine, y1 - RadLine, x1 + RadLine, y1 + RadLine)
                         g.DrawLine(MyPen, x1 + RadLine, y1 - RadLine, x1 - RadLine, y1 + RadLine)
@@ -2296,6 +2302,8 @@ Namespace DEEPEX2014
                         grp.AddRectangle(EmptyRect)
                 End Select
                 grp.CloseFigure()
+                MyPen.Dispose()
+                MyB.Dispose()
             End Sub
             Public Shared Function SimpleMarkListDescriptions() As List(Of String)
                 Dim Strings As New List(Of String)
@@ -2304,6 +2312,7 @@ Namespace DEEPEX2014
                 Strings.Add("x mark")
                 Strings.Add("Rectangle")
                 Strings.Add("Circle")
+                Strings.Add("Triangle")
                 Strings.Add("Circle with cross fill")
                 Strings.Add("Circle with cross, no fill")
                 Strings.Add("Circle with x, no fill")
@@ -2338,8 +2347,8 @@ Namespace DEEPEX2014
                 If MyName.Length > CharsUsed Then
                     Dim OverCount As Integer = MyName.Length - CharsUsed
                     Dim StartIndex As Integer = 10
-                    Dim SecondIndex As Integer = MyName.Length - OverCount + 3 - StartIndex + 1
-                    Dim SecondLength As Integer = MyName.Length - SecondIndex - 1
+                    Dim SecondIndex As Integer = OverCount + 3 + StartIndex
+                    Dim SecondLength As Integer = MyName.Length - SecondIndex
                     OutStr = MyName.Substring(0, StartIndex) & "..." & MyName.Substring(SecondIndex, SecondLength)
                 End If
                 RotateString(g, OutStr, myAngle, XNew, YNew, MyFont)
@@ -2404,6 +2413,9 @@ Namespace DEEPEX2014
                 ptx.X = myrect.Left
                 ptx.Y = myrect.Top
                 g.DrawImage(CopyBitmap, ptx)
+                MyG.Dispose()
+                DumRichTxt.Dispose()
+                CopyBitmap.Dispose()
                 ' OptShowRect draws the frame in MyPen; otherwise the frame is white.
                 If OptShowRect Then
                     g.DrawRectangle(MyPen, myrect)
