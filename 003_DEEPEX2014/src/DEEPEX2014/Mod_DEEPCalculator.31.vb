@@ -120,10 +120,10 @@ Partial Module MOD_DeepCalculator
 
                             ' Is a 50% limit
                             If Use50PerCentLimitModification = True Then
-                                ' The zone starts HtrTOP/2 above the base, while pFrac still holds
+                                ' The zone starts HtrBOT/2 above the base, where pFrac holds
                                 ' PC / HtrBOT. With the numbers above, 40 - 16 x 1 gives 24 in
                                 ' place of 16.
-                                If Hcur >= H - HtrTOP / 2 Then
+                                If Hcur >= H - HtrBOT / 2 Then
                                     PA = PC - pFrac * (H - Hcur)
                                     If OptRecordXML = True Then
                                         MyXML.Add_SimpleText("50% minimum apparent earth pressure modification applied.")
@@ -412,7 +412,7 @@ Partial Module MOD_DeepCalculator
                                                                 "h.a", "c", "corrected", "+",
                                                                 GREEK_Sigma & "h.a K", "a.Coulomb",
                                                                 "K", "a.Rankine",
-                                                                Round(SP.R(MyN), 3), MyI.UnitS)
+                                                                Round(SP.Sa(MyN), 3), MyI.UnitS)
             End If
         End If
 
