@@ -188,7 +188,7 @@ Partial Module MOD_DeepCalculator
                     Ibar *= STL.DeadManInteractionFactor
                     tempECHO = tempECHO & MySpaceS & "*     Impact factor x user factor  I * " & Math.Round(STL.DeadManInteractionFactor, 3) & " = " & Math.Round(Ibar, 3) & vbNewLine
                 End If
-                If OptRecordXML = True Then MyXML.Add_TwoParameterMultiply("User adjusted I=", "f", "I", "f", Math.Round(STL.DeadManInteractionFactor, 3), " ", Math.Round(Ibar, 3), " ")
+                If OptRecordXML = True AndAlso STL.UsePassiveInteractionFactor Then MyXML.Add_TwoParameterMultiply("User adjusted I=", "f", "I", "f", Math.Round(STL.DeadManInteractionFactor, 3), " ", Math.Round(Ibar, 3), " ")
 
                 Return Ibar
             Catch ex As Exception
@@ -257,6 +257,8 @@ Partial Module MOD_DeepCalculator
                 'and unit stress applied.
                 qt = 2 * F1 / Zeff * ImpactF
                 qtbot = qt / Zeff
+                If DR_SIDE = -1 Then ELss = Math.Min(ST.WallTopActive, ST.SurfaceL(ST.SurfaceL.GetUpperBound(0)).Y)
+                If DR_SIDE = 1 Then ELss = Math.Min(ST.WallTopActive, ST.SurfaceR(0).Y)
                 tempECHO = tempECHO & vbNewLine & MySpaceS & "* Embedment depth For upper wall      D1= " & Math.Round(D1, 3) & MyI.UnitL & vbNewLine
                 tempECHO = tempECHO & MySpaceS & "* Total resisting force On upper wall F1= " & Math.Round(F1, 3) & MyI.UnitF & "/" & MyI.UnitL & vbNewLine
                 tempECHO = tempECHO & MySpaceS & "* Max impact stress at lower wall, qT = 2 x Impact factor x F1/ D1 = 2 x " & Math.Round(ImpactF, 3) & " x " & Math.Round(F1, 3) & "/" & Math.Round(Zeff, 3) & " = " & Math.Round(qt, 3) & MyI.UnitS & vbNewLine
@@ -297,7 +299,7 @@ Partial Module MOD_DeepCalculator
                                     P1 = qtbot * (ELss - W2.RES.EL(i))
                                     W2.SpLI(i).R(MyN) += P1
                                 Else
-                                    If i < I2b And MyW.RES.EL(i) >= ELss - Zeff And W2.RES.EL(i + 1) < ELss - Zeff Then
+                                    If i < I2b And W2.RES.EL(i) >= ELss - Zeff And W2.RES.EL(i + 1) < ELss - Zeff Then
                                         P1 = qtbot * (ELss - W2.RES.EL(i))
                                         W2.SpLI(i).R(MyN) += P1
                                         Exit For
@@ -334,7 +336,7 @@ Partial Module MOD_DeepCalculator
                                     P1 = qtbot * (ELss - W2.RES.EL(i))
                                     W2.SpRI(i).R(MyN) += P1
                                 Else
-                                    If i < I2b And MyW.RES.EL(i) >= ELss - Zeff And W2.RES.EL(i + 1) < ELss - Zeff Then
+                                    If i < I2b And W2.RES.EL(i) >= ELss - Zeff And W2.RES.EL(i + 1) < ELss - Zeff Then
                                         P1 = qtbot * (ELss - W2.RES.EL(i))
                                         W2.SpRI(i).R(MyN) += P1
                                         Exit For
