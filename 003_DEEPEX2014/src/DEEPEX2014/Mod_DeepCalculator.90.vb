@@ -219,7 +219,7 @@ Partial Module MOD_DeepCalculator
                     ' For earthquake, the surface angle is averaged over 0.66 of the edge-line
                     ' height. For example, a height of 9 averages over 5.94.
                     Dim XL As Double = RT_SUR_Driving.xp(0) + DR_SIDE * 0.66 * Math.Abs(RT_SUR_Driving.yp(0) - RT_SUR_Driving.yp(RT_SUR_Driving.np))
-                    Dim DX As Double = 2 * XL / RT_SUR_Driving.np
+                    Dim DX As Double = 2 * Math.Abs(XL - RT_SUR_Driving.xp(0)) / RT_SUR_Driving.np
                     Dim Sur_ang_avg As Double = AverageSurfaceAngle_X1X2(MyN, RT_SUR_Driving.xp(0), XL, ST, DS.Staging(Windex).MyWall, P3, DX)
 
                     _EQ_Force = CALC_EQ_R_MononobeEC8_RT_LINE(MyN, DR_SIDE, RT_SUR_Driving, ST, DS.Staging(Windex).Water, DS.ProjectInfo, ST.EQ_kFlag, Sur_ang_avg, _EQ_P_, vbTab, False, Nothing, DS.Staging(Windex).MyWall, MySoils)
@@ -588,8 +588,8 @@ Partial Module MOD_DeepCalculator
             Dim _moment_footings_dr_fx3D As Double = MSE_FootingLoadFxComponentsWithinAndMoment(RT_SUR_Driving, RT_BASE_Driving, DS, MyN, P3.Footings, DR_SIDE, ST, P3, Wres, tempUserCode, SoilCase1, UseStandardFactorB, StandardFactor, DS.Supports(KittuTopLoads(tindex)).X, DepthBelowSurface, footings_mm_fy, footings_mm_dr)
 
             MyXML.Add_SimpleEqual("F", "x.Footings", Math.Round(_moment_footings_dr_fx3D, Dplaces), MyI.UnitWL & " horizontal factored force due to 3D footings")
-            MyXML.Add_SimpleEqual("M", "res.Footings", Math.Round(_moment_footings_dr_fx3D, Dplaces), MyI.UnitWL & " resisting factored moment force due to 3D footings")
-            MyXML.Add_SimpleEqual("M", "dr.Footings", Math.Round(_moment_footings_dr_fx3D, Dplaces), MyI.UnitWL & " overturning factored moment force due to 3D footings")
+            MyXML.Add_SimpleEqual("M", "res.Footings", Math.Round(footings_mm_fy, Dplaces), MyI.UnitWL & " resisting factored moment force due to 3D footings")
+            MyXML.Add_SimpleEqual("M", "dr.Footings", Math.Round(footings_mm_dr, Dplaces), MyI.UnitWL & " overturning factored moment force due to 3D footings")
 
             Dim _moment_base_dr_fy As Double = _base_RES_Rl_net + _wbase_M + structural_LL_RES_M + _m_resist_uld + _moment_base_RES_Rl_M_supp
             MyXML.Add_FiveParameterAdd(GREEK_Sigma_CAP & "M", "res.tot", "M", "res.w", "", "+", GREEK_Sigma_CAP & ".M", "v.res.friction", "", "+", GREEK_Sigma_CAP & ".M", "res.LL", "", "+", "M", "res.QLy", "", "+", GREEK_Sigma_CAP & "M", "res", "", Math.Round(_moment_base_dr_fy, Dplaces), MyI.UnitWL & " resisting moment")
@@ -724,7 +724,7 @@ Partial Module MOD_DeepCalculator
           P3)
 
             If tempUserCode.S(0).F_BearingMSE <> 1.0# Then
-                Dim f As Double = Math.Max(tempUserCode.S(0).F_Bearing, 1)
+                Dim f As Double = Math.Max(tempUserCode.S(0).F_BearingMSE, 1)
                 Res_MSE_bear_q *= 1 / f
 
                 MyXML.Add_SimpleEqual("FS", "bearing.MSE", Math.Round(f, 3), " factor for bearing capacity")
