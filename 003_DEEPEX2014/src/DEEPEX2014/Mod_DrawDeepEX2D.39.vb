@@ -38,11 +38,11 @@ Partial Module MOD_DrawDeepEX2D
             Next
             Dim BA1, ba2 As Double
             BA1 = sg.THETA1 + AngOffsetDEG
-            ba2 = BA1 + sg.THETA + AngOffsetDEG
+            ba2 = BA1 + sg.THETA
             ' Reversed panels swap which angle holds p0/p1 and which holds p2/p3.
             If sg.IsReversed Then
                 ba2 = sg.THETA1 + AngOffsetDEG
-                BA1 = BA1 + sg.THETA + AngOffsetDEG
+                BA1 = BA1 + sg.THETA
             End If
             ' The +90 degree shift puts angle 0 at X = 0, Z = OR_IN, and 90 degrees at X = -OR_IN.
             ' The plan view draws X = R·Cos across and width along Y.
@@ -193,7 +193,7 @@ Partial Module MOD_DrawDeepEX2D
                     P.Insert(3, New Node3D With {.Y = W / 2, .X = -OR_IN})
                     Dim S1 As Integer = P.Count - 1
 
-                    P.Add(New Node3D With {.Y = -W / 2, .X = -OR_IN})
+                    P.Insert(P.Count - 1, New Node3D With {.Y = -W / 2, .X = -OR_IN})
                 End If
             End If
             ' Here the panel crosses the angle where X reaches +OR_IN (sine goes from - to +). The
@@ -208,7 +208,7 @@ Partial Module MOD_DrawDeepEX2D
                 Else
                     P.Insert(3, New Node3D With {.Y = W / 2, .X = OR_IN})
                     Dim S1 As Integer = P.Count - 1
-                    P.Add(New Node3D With {.Y = -W / 2, .X = OR_IN})
+                    P.Insert(P.Count - 1, New Node3D With {.Y = -W / 2, .X = OR_IN})
                 End If
             End If
 
@@ -256,7 +256,10 @@ Partial Module MOD_DrawDeepEX2D
                 Dim SBD As New SolidBrush(Color.FromArgb(65, Color.LightGray))
                 gr.FillPath(MyFillBrush, pth)
                 gr.DrawPath(AEP, pth)
+                AEP.Dispose()
+                SBD.Dispose()
             End If
+            pth.Dispose()
 
 
         End Sub
@@ -293,7 +296,7 @@ Partial Module MOD_DrawDeepEX2D
 
                     KX.Add(New Node3D With {.X = -tDX / 2})
                     KX.Add(New Node3D With {.X = tDX / 2})
-                Case MOD_SegmentalLining.JointType.Normal Or MOD_SegmentalLining.JointType.Pin
+                Case MOD_SegmentalLining.JointType.Normal, MOD_SegmentalLining.JointType.Pin
 
                     'CLOCKWISE FROM INSIDE TUNNELS [WHEN PINTED THE INSIDE IS IN THE FOREGROUND]
 
@@ -510,6 +513,10 @@ Partial Module MOD_DrawDeepEX2D
                         XNEW = XI5 - CDbl(JW) / CDbl(SnapFractions) * (XI5 - XI4)
                         KX.Insert(waterstopIndex, New Node3D With {.X = XNEW, .Y = 0})
                     Next
+                    If WaterStopIndices(0) >= 0 And WaterStopIndices(1) >= 0 Then
+                        WaterStopIndices(0) += SnapFractions - 1
+                        WaterStopIndices(1) += SnapFractions - 1
+                    End If
 
                     For JW = 0 To KX.Count - 1
                         ' Each node is lifted onto a circle of radius rConvex with Y += r -
@@ -646,8 +653,8 @@ Partial Module MOD_DrawDeepEX2D
             MyG.UseAutoScaleX = False
             MyG.UseAutoScaleY = False
 
-            MyG.Xmax = MyG.Xmin + ((MyWidth - Xo) * MyG.ScaleX)
-            MyG.Ymin = MyG.Ymax - ((MyHeight - Yo) * MyG.ScaleY)
+            MyG.Xmax = MyG.Xmin + ((MyWidth - Xo) / MyG.ScaleX)
+            MyG.Ymin = MyG.Ymax - ((MyHeight - Yo) / MyG.ScaleY)
             Dim TS As MOD_Tunnels.TunnelSection = MOD_Tunnels.TunnelSection.ReturnBasedOnTag(T.SectionTag, P3.TunnelSections)
             T.Draw(MyN, gr, MyG, Xo, Yo, TS, P3.Soils, P3, OverrideRingIndex)
 
