@@ -326,7 +326,7 @@ Module MOD_HoekBrown
                 ' 6.62 before the mb/mi factor.
                 Dim cr1 As Double = sci / (0.81 * mi + 7) * mb / mi
 
-                Dim ratio As Double = Math.Max(cr1 + s3, 0) / cr1
+                Dim ratio As Double = If(Double.IsNaN(s3), 0, Math.Max(cr1 + s3, 0) / cr1)
                 c = c * ratio ^ 2
                 FR = Math.Atan(Math.Tan(FR) * ratio ^ 2)
 
