@@ -584,9 +584,9 @@ Module MOD_InclinometerCalibration
                                                          End SyncLock
 
                                                      Catch ex As Exception
-                                                         ' Only exceptions that escape the evaluation arrive
-                                                         ' here. The evaluation functions catch their own
-                                                         ' errors and return Double.MaxValue, and that leaves
+                                                         ' Exceptions from the evaluation arrive here. The
+                                                         ' analysis function catches its own errors, and its
+                                                         ' Nothing result scores Double.MaxValue, which leaves
                                                          ' failureCount unchanged.
                                                          Console.WriteLine("  Individual " & taskIndex & " evaluation failed: " & ex.Message)
                                                          fitness(taskIndex) = Double.MaxValue
@@ -603,6 +603,7 @@ Module MOD_InclinometerCalibration
                 ' Wait for all parallel evaluations to complete
                 completionEvent.WaitOne()
                 completionEvent.Reset()
+                completionEvent.Dispose()
 
                 ' Error handling - too many failures
                 If failureCount > geneticParams.PopulationSize * 0.5 Then
@@ -924,9 +925,9 @@ Module MOD_InclinometerCalibration
                 Return If(totalWeight > 0, totalWeightedError / totalWeight, Double.MaxValue)
 
             Catch ex As Exception
-                ' Errors are swallowed without logging in the threaded path, and the individual
-                ' simply scores Double.MaxValue.
-                Return Double.MaxValue
+                ' Errors are passed on to the queued work item, which logs them and counts the
+                ' individual as failed.
+                Throw
             End Try
         End Function
 
@@ -977,6 +978,8 @@ Module MOD_InclinometerCalibration
                         Dim wallDisplacements(DS.Staging(wall).Wres.dx.GetUpperBound(0), DS.Staging(wall).Wres.dx.GetUpperBound(1)) As Double
                         Array.Copy(DS.Staging(wall).Wres.dx, wallDisplacements, DS.Staging(wall).Wres.dx.Length)
                         newCachedResult.WallDisplacements.Add(wallDisplacements)
+                    Else
+                        newCachedResult.WallDisplacements.Add(Nothing)
                     End If
                 Next
 
@@ -1034,6 +1037,8 @@ Module MOD_InclinometerCalibration
                         Dim wallDisplacements(DS.Staging(wall).Wres.dx.GetUpperBound(0), DS.Staging(wall).Wres.dx.GetUpperBound(1)) As Double
                         Array.Copy(DS.Staging(wall).Wres.dx, wallDisplacements, DS.Staging(wall).Wres.dx.Length)
                         newCachedResult.WallDisplacements.Add(wallDisplacements)
+                    Else
+                        newCachedResult.WallDisplacements.Add(Nothing)
                     End If
                 Next
 
@@ -1137,7 +1142,7 @@ Module MOD_InclinometerCalibration
                     Dim wallIndex As Integer = target.WallIndex
                     ' For cached results, a wall index at or beyond the list count yields zeros
                     ' for every point of the target.
-                    If wallIndex >= 0 AndAlso wallIndex < cachedResult.WallDisplacements.Count Then
+                    If wallIndex >= 0 AndAlso wallIndex < cachedResult.WallDisplacements.Count AndAlso cachedResult.WallDisplacements(wallIndex) IsNot Nothing Then
                         Dim wallDx = cachedResult.WallDisplacements(wallIndex)
 
                         For i = 0 To target.WallNodeCorrespondence.Count - 1
@@ -1160,7 +1165,7 @@ Module MOD_InclinometerCalibration
                 Else
                     ' Soil-based inclinometer - interpolate from nearest wall using cached data
                     Dim nearestWallIndex As Integer = FindNearestWallToSoilInclinometer(target, DS)
-                    If nearestWallIndex >= 0 AndAlso nearestWallIndex < cachedResult.WallDisplacements.Count Then
+                    If nearestWallIndex >= 0 AndAlso nearestWallIndex < cachedResult.WallDisplacements.Count AndAlso cachedResult.WallDisplacements(nearestWallIndex) IsNot Nothing Then
                         Dim wallDx = cachedResult.WallDisplacements(nearestWallIndex)
 
                         For i = 0 To target.TargetDepths.Count - 1
