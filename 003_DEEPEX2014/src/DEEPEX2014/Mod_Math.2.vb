@@ -578,7 +578,7 @@ L0:
     Public Function BooleanArrayReturnFirstTrue(ByRef L() As Boolean) As Integer
         Dim i, imax As Integer
         If L Is Nothing Then Return -1
-        If L.GetUpperBound(0) = 0 Then
+        If L.GetUpperBound(0) < 0 Then
             Return -1
         Else
             imax = L.GetUpperBound(0)
@@ -766,13 +766,13 @@ L0:
                     Return False
                 End If
                 If Math.Sin(angRAD) > 0 Then
-                    If Y1 > N1.Y Then
+                    If Y1 > NC.Y Then
                         Nint.X = NC.X
                         Nint.Y = Y1
                         Return True
                     End If
                 Else
-                    If Y1 < N1.Y Then
+                    If Y1 < NC.Y Then
                         Nint.X = NC.X
                         Nint.Y = Y1
                         Return True
@@ -823,13 +823,13 @@ L0:
                     Return False
                 End If
                 If Math.Sin(angRAD) > 0 Then
-                    If Y1 > N1.Y Then
+                    If Y1 > NC.Y Then
                         Nint.X = NC.X
                         Nint.Y = Y1
                         Return True
                     End If
                 Else
-                    If Y1 < N1.Y Then
+                    If Y1 < NC.Y Then
                         Nint.X = NC.X
                         Nint.Y = Y1
                         Return True
