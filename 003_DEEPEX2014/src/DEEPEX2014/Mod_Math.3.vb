@@ -338,7 +338,7 @@ L0:
         x2 = P1.x
         y2 = P1.y
         FindProjectionPointToLine(y1, x1, angle, x2, y2, PrjNode.x, PrjNode.y)
-        DistResult = Math.Sqrt((Math.Pow((P1.x - PrjNode.x), 2)) + Math.Pow((P1.y - PrjNode.y), 2) + (P1.z - PrjNode.z))
+        DistResult = Math.Sqrt((Math.Pow((P1.x - PrjNode.x), 2)) + Math.Pow((P1.y - PrjNode.y), 2))
         Return DistResult
     End Function
 
@@ -350,7 +350,7 @@ L0:
         x2 = P1.X
         y2 = P1.Y
         FindProjectionPointToLine(y1, x1, angle, x2, y2, PrjNode.X, PrjNode.Y)
-        DistResult = Math.Sqrt((Math.Pow((P1.X - PrjNode.X), 2)) + Math.Pow((P1.Y - PrjNode.Y), 2) + (P1.Z - PrjNode.Z))
+        DistResult = Math.Sqrt((Math.Pow((P1.X - PrjNode.X), 2)) + Math.Pow((P1.Y - PrjNode.Y), 2))
         Return DistResult
     End Function
 
