@@ -362,7 +362,7 @@ myerr:
                 ' vertex the earlier segment is used. Yint and Iint are left unchanged when
                 ' nothing matches.
                 If Xa <= Xint And Xint <= Xb Then
-                    Yint = Y(i) + (Y(i + 1) - Y(i)) * (Xint - X(i)) / (X(i + 1) - X(i))
+                    Yint = If(X(i + 1) = X(i), Y(i), Y(i) + (Y(i + 1) - Y(i)) * (Xint - X(i)) / (X(i + 1) - X(i)))
                     Iint = i
                     Find_Path_surfaceY_at_x = True
                     Exit Function
@@ -745,7 +745,7 @@ L0:
                 Dim D1 As Double = Node_DistancePlan(P(i), P(i - 1))
                 Dim d2 As Double = Node_DistancePlan(P(i - 1), pINT)
                 pINT.Z = P(i - 1).Z + d2 * (P(i).Z - P(i - 1).Z) / D1
-                nInt.Add(pINT)
+                nInt.Add(pINT.Clone)
                 ' Only hits strictly inside the segment, compared to 4 decimals, are inserted, so
                 ' a hit on an existing vertex does not duplicate it. Every hit still goes into
                 ' nInt.
