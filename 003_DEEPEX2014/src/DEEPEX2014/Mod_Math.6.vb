@@ -125,8 +125,8 @@ Partial Module Mod_Math
     ''' Winding test that sums the signed angle at (X, Y) over every edge, including the edge from
     ''' the last point back to the first. Outside, the angles cancel to about 0. Inside, they add to
     ''' about ±2π, so either winding order works. A repeated closing point adds a zero angle, so
-    ''' open and closed lists give the same result. The sum is kept in Single, and 0.000001 only
-    ''' separates zero from non-zero totals.
+    ''' open and closed lists give the same result. The sum is kept in Single, and 0.001 only
+    ''' separates zero, up to Single round-off, from non-zero totals.
     ''' </summary>
     Public Function PointInPolygon(points As ModMain.Dpoint(), X As Single, Y As Single) As Boolean
 
@@ -137,7 +137,7 @@ Partial Module Mod_Math
             Angle = Angle + GetAngle(points(i).X, points(i).Y, X, Y, points(i + 1).X, points(i + 1).Y)
         Next
 
-        Return Abs(Angle) > 0.000001
+        Return Abs(Angle) > 0.001
     End Function
     Public Function PointInPolygon(ByRef points As List(Of ModMain.Dpoint), X As Double, Y As Double) As Boolean
 
@@ -403,12 +403,14 @@ Partial Module Mod_Math
                 Aradian = Aradian - PI / 2
                 m = Math.Tan(Aradian)
                 TangentOfPointToCircle = True
+                Exit Function
             End If
             If Y1 = LowerY Then
                 Aradian = FindAnglefromX(X1, Y1, XC, 0)
                 Aradian = Aradian - PI / 2
                 m = Math.Tan(Aradian)
                 TangentOfPointToCircle = True
+                Exit Function
             End If
 
             ' A point strictly inside the circle has no tangent line and returns False.
@@ -420,7 +422,7 @@ Partial Module Mod_Math
         Dim AK As Double
 
         Ry = XC - X1
-        Rx = Math.Sqrt((Ry ^ 2) + (Y1 ^ 2))
+        Rx = Math.Sqrt((Ry ^ 2) + ((Y1 - YC) ^ 2))
         AK = Math.Asin(R / Rx)
 
         Dim OK As Double
@@ -454,7 +456,7 @@ Partial Module Mod_Math
         deltaXY = Math.Abs(L * Math.Cos(USEalphaZ))
         N2.X = N1.X + deltaXY * Math.Cos(USEalphaXY)
         N2.Y = N1.Y + deltaXY * Math.Sin(USEalphaXY)
-        N2.Z = N1.Z + deltaXY * Math.Sin(USEalphaZ)
+        N2.Z = N1.Z + L * Math.Sin(USEalphaZ)
 
         Return N2
     End Function
