@@ -741,7 +741,7 @@ Partial Module Mod_Math
 
         N1.X = N1.X + OFX * Math.Cos(AlphaXYRAD)
         N1.Y = N1.Y + OFX * Math.Sin(AlphaXYRAD)
-        N1.Z = N1.Z + OFX * Math.Sin(AzRAD)
+        N1.Z = N1.Z + OFFset * Math.Sin(AzRAD)
     End Sub
     Sub OffSetNodeRAD(ByRef N1 As MOD_RC_Slab.Node3D, ByRef OFFset As Double, ByRef AlphaXYRAD As Double, ByRef AzRAD As Double)
         Dim OFX As Double
