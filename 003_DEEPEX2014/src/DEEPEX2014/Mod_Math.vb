@@ -413,9 +413,8 @@ Partial Module Mod_Math
             Dim i1 As Integer
             i1 = AA.GetUpperBound(0)
             ReDim BB(0 To i1)
-            ' Arrays are reference types, so after this BB and AA are the same array. The array
-            ' made by ReDim is dropped, and later changes through either name show in both.
-            BB = AA
+            ' The items are copied into the new array made by ReDim, so BB and AA stay independent.
+            Array.Copy(AA, BB, i1 + 1)
         Catch ex As Exception
 
         End Try
