@@ -322,7 +322,7 @@ Partial Module MOD_PARATIE
                 iAt = R_Side
                 ' Tol2 lifts the cut elevation by 1e-7, so the wedge starts just above the layer
                 ' boundary rather than exactly on it.
-                RXi = PassiveWedgeForce_AtXZ(MyN, iAt, DS.Water(iW, i), PenLimsX, ELtop + Tol2, MyWtemp, DS.Staging(iW).S(MyN), DS.Staging(0).S(MyN), DS.ProjectInfo.UnitSystem, MySoils, MyB, tempUserCode, DS, True, PlXi, PlZ, PeetCostN, Xcrit(i), Zcrit(i), True, CostNEW, CostOLD, RXiCV, RXiPK, DS.Staging(iW).MyWall, p3)
+                RXi = PassiveWedgeForce_AtXZ(MyN, iAt, DS.Water(iW, MyN), PenLimsX, ELtop + Tol2, MyWtemp, DS.Staging(iW).S(MyN), DS.Staging(0).S(MyN), DS.ProjectInfo.UnitSystem, MySoils, MyB, tempUserCode, DS, True, PlXi, PlZ, PeetCostN, Xcrit(i), Zcrit(i), True, CostNEW, CostOLD, RXiCV, RXiPK, DS.Staging(iW).MyWall, p3)
                 RXpass(i) = RXi
                 RXpassCV(i) = RXiCV
                 RXpassPK(i) = RXiPK
@@ -336,7 +336,7 @@ Partial Module MOD_PARATIE
             i = ncvLayers
             tempECHO = tempECHO & tempSpace & tempSpace & "*Start passive wedge analysis Layer " & i & ": Top elevation= " & BOT_PASSIVE_ZONE & ", Bottom Elevation= " & z_toplayer(i) & vbCrLf
             iAt = R_Side
-            RXi = PassiveWedgeForce_AtXZ(MyN, iAt, DS.Water(iW, i), PenLimsX, TOP_PASSIVE_ZONE + Tol2, MyWtemp, DS.Staging(iW).S(MyN), DS.Staging(0).S(MyN), DS.ProjectInfo.UnitSystem, MySoils, MyB, tempUserCode, DS, True, PlXi, PlZ, PeetCostN, Xcrit(i), Zcrit(i), True, CostNEW, CostOLD, RXiCV, RXiPK, DS.Staging(iW).MyWall, p3)
+            RXi = PassiveWedgeForce_AtXZ(MyN, iAt, DS.Water(iW, MyN), PenLimsX, TOP_PASSIVE_ZONE + Tol2, MyWtemp, DS.Staging(iW).S(MyN), DS.Staging(0).S(MyN), DS.ProjectInfo.UnitSystem, MySoils, MyB, tempUserCode, DS, True, PlXi, PlZ, PeetCostN, Xcrit(i), Zcrit(i), True, CostNEW, CostOLD, RXiCV, RXiPK, DS.Staging(iW).MyWall, p3)
             RXpass(i) = RXi
             RXpassCV(i) = RXiCV
             RXpassPK(i) = RXiPK
