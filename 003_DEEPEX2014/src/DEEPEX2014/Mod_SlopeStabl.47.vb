@@ -58,6 +58,7 @@ Partial Module MOD_SlopeStabl
             ' These arrays are resized to IsActive's bound so the loop below cannot index past
             ' them. Saving therefore changes the object: extra stages are dropped and new ones
             ' start at 0 or False.
+            If Not (UseCapacityLoss.GetUpperBound(0) = n) Then ReDim Preserve UseCapacityLoss(n)
             If Not (CapLoss.GetUpperBound(0) = n) Then ReDim Preserve CapLoss(n)
             If Not (Tcorroded.GetUpperBound(0) = n) Then ReDim Preserve Tcorroded(n)
             If Not (CustomCap.GetUpperBound(0) = n) Then ReDim Preserve CustomCap(n)
