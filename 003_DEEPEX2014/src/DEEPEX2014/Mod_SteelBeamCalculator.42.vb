@@ -239,7 +239,7 @@ Partial Module MOD_SteelBeamCalculator
                     Area_vY = (S.A * S.D / (S.D + S.bf))
                     MyCalc.Add_TwoParameterFraction("HS section shear area A", "vy", "D x A", "st", "D + b", "f", Math.Round(Area_vY, MyI.RoundA), "")
                 Case Is = SECTION_INDEX.Pipe
-                    Area_vY = 0.6 * S.A / PI
+                    Area_vY = 2 * S.A / PI
                     MyCalc.Add_TwoParameterMultiply("Pipe section shear area A", "vy", "0.6", "", "A", "st", Math.Round(Area_vY, MyI.RoundA), "")
 
             End Select
