@@ -355,8 +355,8 @@ Namespace DEEPEX2014
 
 
                 For Each ss In Me.StageProperties
-                    If ss.MyN <= MyN Then
-                        ss.MyN += MyN
+                    If ss.MyN >= MyN Then
+                        ss.MyN += 1
 
                     End If
                 Next
