@@ -31,10 +31,10 @@ Public Class MultiMeshSegment
     ''' </summary>
     Public Sub EliminateDegeneracies(ByVal seg As MeshSegment)
         'Top Segment
-        For i = 0 To Topsegments.Count - 1
+        For i = Topsegments.Count - 1 To 0 Step -1
             If Topsegments(i).Active = True Then
                 Dim res = SegmentsIntersecting(seg, Topsegments(i))
-                If res(0) = 2 Then
+                If res(0) = 2 AndAlso res(1) = 2 Then
                     If res(2) = 1 Then
                         Topsegments(i).Active = False
                         ' The arguments are read before Insert runs, so this is still the old
@@ -52,10 +52,10 @@ Public Class MultiMeshSegment
             End If
         Next
         'Left segments
-        For i = 0 To leftsegments.Count - 1
+        For i = leftsegments.Count - 1 To 0 Step -1
             If leftsegments(i).Active = True Then
                 Dim res = SegmentsIntersecting(seg, leftsegments(i))
-                If res(0) = 2 Then
+                If res(0) = 2 AndAlso res(1) = 2 Then
                     If res(2) = 1 Then
                         leftsegments(i).Active = False
                         leftsegments.Insert(i, New MeshSegment(seg.n1, leftsegments(i).n2))
@@ -69,10 +69,10 @@ Public Class MultiMeshSegment
             End If
         Next
         'Right Segments
-        For i = 0 To rightsegments.Count - 1
+        For i = rightsegments.Count - 1 To 0 Step -1
             If rightsegments(i).Active = True Then
                 Dim res = SegmentsIntersecting(seg, rightsegments(i))
-                If res(0) = 2 Then
+                If res(0) = 2 AndAlso res(1) = 2 Then
                     If res(2) = 1 Then
                         rightsegments(i).Active = False
                         rightsegments.Insert(i, New MeshSegment(seg.n1, rightsegments(i).n2))
@@ -86,10 +86,10 @@ Public Class MultiMeshSegment
             End If
         Next
         'Bottom Segments
-        For i = 0 To Bottomsegments.Count - 1
+        For i = Bottomsegments.Count - 1 To 0 Step -1
             If Bottomsegments(i).Active = True Then
                 Dim res = SegmentsIntersecting(seg, Bottomsegments(i))
-                If res(0) = 2 Then
+                If res(0) = 2 AndAlso res(1) = 2 Then
                     If res(2) = 1 Then
                         Bottomsegments(i).Active = False
                         Bottomsegments.Insert(i, New MeshSegment(seg.n1, Bottomsegments(i).n2))
@@ -125,7 +125,7 @@ Public Class MultiMeshSegment
         End If
 
         If (Dperp = 0) And (k = 0) Then
-            If (0 <= dotProduct(w, u)) And (dotProduct(w, u) <= dotProduct(u, u)) Or (0 <= dotProduct(w, v)) And (dotProduct(w, v) <= dotProduct(v, v)) Then
+            If (0 <= dotProduct(w, u)) And (dotProduct(w, u) <= dotProduct(u, u)) Or (0 <= -dotProduct(w, v)) And (-dotProduct(w, v) <= dotProduct(v, v)) Then
                 'returns whether thery overlap or not
                 Return {1}
             Else
