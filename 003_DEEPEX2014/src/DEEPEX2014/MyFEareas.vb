@@ -103,10 +103,15 @@ Friend Class FEsoilzone
             Dim reply = SegmentsIntersecting(
             New MeshSegment(New MeshNode(0, xp(i), yp(i), 0), New MeshNode(0, xp(i + 1), yp(i + 1), 0)),
             New MeshSegment(New MeshNode(0, xz, yz, 0), New MeshNode(0, xo, yo, 0)))
-            ' Any collinear or endpoint contact with an edge counts as inside at once, without
-            ' counting further crossings.
-            If reply(0) = 1 Or reply(0) = 2 Then
-                Return True
+            ' A point lying on an edge counts as inside at once. Where the ray only passes through
+            ' a vertex, that vertex is taken as lying on the non-positive side of the ray, and an
+            ' edge along the ray is not counted.
+            If reply(0) = 1 Then
+                If xo >= Min(xp(i), xp(i + 1)) And xo <= Max(xp(i), xp(i + 1)) And yo >= Min(yp(i), yp(i + 1)) And yo <= Max(yp(i), yp(i + 1)) Then Return True
+            ElseIf reply(0) = 2 Then
+                If reply.Length = 1 OrElse reply(1) = 1 Then Return True
+                Dim k As Integer = If(reply(2) = 1, i + 1, i)
+                If (xo - xz) * (yp(k) - yz) - (yo - yz) * (xp(k) - xz) > 0 Then cnt = cnt + 1
             ElseIf reply(0) = 3 Then
                 cnt = cnt + 1
             End If
