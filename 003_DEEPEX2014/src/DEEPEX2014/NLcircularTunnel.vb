@@ -421,9 +421,9 @@ Class NLcircularTunnel
             Dim numStages As Integer = DSref.Nstages
             Dim stageTmp As Integer
             For stageTmp = 0 To numStages
-                ' The soil is looked up at the tunnel centre for stage 0, so every node gets the
-                ' same soil index.
-                lid(i) = SoilIndexAt_XYZ(0, xc, yc, MyBoring, DSref, DSref.UseCustomLineMode, Project3D.Soils, Project3D)
+                ' The soil is looked up at the tunnel centre, trying stages in order, so every
+                ' node gets the same soil index.
+                lid(i) = SoilIndexAt_XYZ(stageTmp, xc, yc, MyBoring, DSref, DSref.UseCustomLineMode, Project3D.Soils, Project3D)
                 If lid(i) > -1 Then Exit For
             Next
 
@@ -751,12 +751,14 @@ Class NLcircularTunnel
         Info.WorkingDirectory = analysisUrl.TrimEnd("\"c)
         Info.WindowStyle = ProcessWindowStyle.Normal
 
-        Dim exproc As Process = Process.Start(Info)
+        Dim exitcode As Integer
+        Using exproc As Process = Process.Start(Info)
 
         ' The call blocks until the solver exits. Results are read only after this returns.
         exproc.WaitForExit()
 
-        Dim exitcode As Integer = exproc.ExitCode << 24 >> 24 ' the engine's code, read back as the signed byte a process status is on Linux (its -1 arrives as 255)
+        exitcode = exproc.ExitCode << 24 >> 24 ' the engine's code, read back as the signed byte a process status is on Linux (its -1 arrives as 255)
+        End Using
         ' -1: every stage is solved. Any other code is the stage the engine stopped at (the model's
         ' stage i is the section's stage i): its results are written, those of later stages are not.
         Select Case exitcode
@@ -771,20 +773,20 @@ Class NLcircularTunnel
         '1. import displacements
         For stg = 0 To lastStage
             Dim dispFile As String = resultsUrl & "/OUTdisp" & stg & ".txt"
-            Dim Dispsr As New StreamReader(dispFile)
+            Using Dispsr As New StreamReader(dispFile)
             ' Displacements accumulate: stage 0 is taken as read, and each later stage adds its
             ' file to the previous stage. Stages must therefore be imported in increasing order. A
             ' stage whose lining is inactive keeps whatever value its array already holds.
             importDisp(stg, Results, Dispsr, DSref.ProjectInfo.ConvLD, False)
-            Dispsr.Dispose()
+            End Using
         Next
 
         For stg = 0 To lastStage
             '2. import stresses
             Dim stressFile As String = resultsUrl & "/OUTstress" & stg & ".txt"
-            Dim stressSr As New StreamReader(stressFile)
+            Using stressSr As New StreamReader(stressFile)
             importStress(stg, Results, stressSr)
-            stressSr.Dispose()
+            End Using
         Next
 
     End Sub
