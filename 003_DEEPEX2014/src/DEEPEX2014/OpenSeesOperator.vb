@@ -55,7 +55,7 @@ Module OpenSeesOperator
         Dim objWMIService
         Dim Closed As Boolean = True
         Dim colItems
-        Dim objItem As Process
+        Dim objItem
 
         ' Re-queries the process list with no delay until no matching process is left.
         Do While Closed
@@ -66,11 +66,11 @@ Module OpenSeesOperator
             objWMIService = GetObject("winmgmts:  ")
 
             If Environment.Is64BitOperatingSystem Then
-                colItems = objWMIService.InstancesOf("Win64_process")
+                colItems = objWMIService.InstancesOf("Win32_process")
                 For Each objItem In colItems
                     ' Matches only process names that begin with name. name must be upper case,
-                    ' because ProcessName is upper-cased first.
-                    If InStr(UCase(objItem.ProcessName), name) = 1 Then
+                    ' because Name is upper-cased first.
+                    If InStr(UCase(objItem.Name), name) = 1 Then
                         Closed = True
                         Exit For
                     End If
@@ -78,7 +78,7 @@ Module OpenSeesOperator
             Else
                 colItems = objWMIService.InstancesOf("Win32_process")
                 For Each objItem In colItems
-                    If InStr(UCase(objItem.ProcessName), name) = 1 Then
+                    If InStr(UCase(objItem.Name), name) = 1 Then
                         Closed = True
                         Exit For
                     End If
@@ -243,9 +243,9 @@ Module OpenSeesOperator
             Else
 
                 ' The angle is in degrees; times 2π/360 it becomes radians. At 0 this reduces to
-                ' the first branch. At 90, DX takes the second column and DZ the first.
+                ' the first branch. At 90, DX takes the second column and DZ the negated first.
                 stress.PYpileRES(I).DX = CDbl(linee(0)) * Cos(angle * 2 * PI / 360.0) + CDbl(linee(1)) * Sin(angle * 2 * PI / 360)
-                stress.PYpileRES(I).DZ = CDbl(linee(1)) * Cos(angle * 2 * PI / 360.0) + CDbl(linee(0)) * Sin(angle * 2 * PI / 360)
+                stress.PYpileRES(I).DZ = CDbl(linee(1)) * Cos(angle * 2 * PI / 360.0) - CDbl(linee(0)) * Sin(angle * 2 * PI / 360)
                 stress.PYpileRES(I).RY = CDbl(linee(2))
 
                 stress.PYpileRES(I).DX *= MyI.ConvLD
@@ -385,7 +385,7 @@ Module OpenSeesOperator
                 I += 1
             Else
 
-                ' Same angle handling as the single-pile reader, combining columns 0 and 2; DY is
+                ' Combines columns 0 and 2 using the angle; DY is
                 ' unchanged.
                 stress.PYpileRES(I).DX = CDbl(linee(0)) * Cos(angle * 2 * PI / 360.0) + CDbl(linee(2)) * Sin(angle * 2 * PI / 360)
                 stress.PYpileRES(I).DY = CDbl(linee(1))
