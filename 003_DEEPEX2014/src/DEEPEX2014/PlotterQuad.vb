@@ -232,7 +232,7 @@ Public Class PlotterQuad
         ' (0.75, 0.5), ag = -0.125, aeta = 0.375 and answer2 = 0, so eta = 0, and the other root,
         ' 3, lies outside the element. A negative discriminant makes Math.Sqrt return NaN, and the
         ' result is then NaN.
-        answer1 = ((-aeta + Math.Sqrt(aeta ^ 2 - 4 * ag * answer2)) / (2 * ag))
+        answer1 = If(ag = 0, -answer2 / aeta, ((-aeta + Math.Sqrt(aeta ^ 2 - 4 * ag * answer2)) / (2 * ag)))
         ' xi is recovered from x = a1 + a2*xi + a3*eta + a4*xi*eta. In the example above xi = 0,
         ' all four shape functions are 0.25, and the result is the average of the four corners.
         xlc = (vx - a1 - a3 * answer1) / (a2 + a4 * answer1)
@@ -261,7 +261,7 @@ Public Class PlotterQuad
         aeta = a4 * b1 - a1 * b4 + a2 * b3 - a3 * b2 + vx * b4 - vy * a4
         answer2 = a2 * b1 - a1 * b2 + vx * b2 - vy * a2
 
-        answer1 = ((-aeta + Math.Sqrt(aeta ^ 2 - 4 * ag * answer2)) / (2 * ag))
+        answer1 = If(ag = 0, -answer2 / aeta, ((-aeta + Math.Sqrt(aeta ^ 2 - 4 * ag * answer2)) / (2 * ag)))
         xlc = (vx - a1 - a3 * answer1) / (a2 + a4 * answer1)
         ylc = answer1
 
@@ -285,7 +285,7 @@ Public Class PlotterQuad
         aeta = a4 * b1 - a1 * b4 + a2 * b3 - a3 * b2 + vx * b4 - vy * a4
         answer2 = a2 * b1 - a1 * b2 + vx * b2 - vy * a2
 
-        answer1 = ((-aeta + Math.Sqrt(aeta ^ 2 - 4 * ag * answer2)) / (2 * ag))
+        answer1 = If(ag = 0, -answer2 / aeta, ((-aeta + Math.Sqrt(aeta ^ 2 - 4 * ag * answer2)) / (2 * ag)))
         xlc = (vx - a1 - a3 * answer1) / (a2 + a4 * answer1)
         ylc = answer1
 
@@ -309,7 +309,7 @@ Public Class PlotterQuad
         aeta = a4 * b1 - a1 * b4 + a2 * b3 - a3 * b2 + vx * b4 - vy * a4
         answer2 = a2 * b1 - a1 * b2 + vx * b2 - vy * a2
 
-        answer1 = ((-aeta + Math.Sqrt(aeta ^ 2 - 4 * ag * answer2)) / (2 * ag))
+        answer1 = If(ag = 0, -answer2 / aeta, ((-aeta + Math.Sqrt(aeta ^ 2 - 4 * ag * answer2)) / (2 * ag)))
         xlc = (vx - a1 - a3 * answer1) / (a2 + a4 * answer1)
         ylc = answer1
 
@@ -333,7 +333,7 @@ Public Class PlotterQuad
         aeta = a4 * b1 - a1 * b4 + a2 * b3 - a3 * b2 + vx * b4 - vy * a4
         answer2 = a2 * b1 - a1 * b2 + vx * b2 - vy * a2
 
-        answer1 = ((-aeta + Math.Sqrt(aeta ^ 2 - 4 * ag * answer2)) / (2 * ag))
+        answer1 = If(ag = 0, -answer2 / aeta, ((-aeta + Math.Sqrt(aeta ^ 2 - 4 * ag * answer2)) / (2 * ag)))
         xlc = (vx - a1 - a3 * answer1) / (a2 + a4 * answer1)
         ylc = answer1
 
@@ -358,7 +358,7 @@ Public Class PlotterQuad
         aeta = a4 * b1 - a1 * b4 + a2 * b3 - a3 * b2 + vx * b4 - vy * a4
         answer2 = a2 * b1 - a1 * b2 + vx * b2 - vy * a2
 
-        answer1 = ((-aeta + Math.Sqrt(aeta ^ 2 - 4 * ag * answer2)) / (2 * ag))
+        answer1 = If(ag = 0, -answer2 / aeta, ((-aeta + Math.Sqrt(aeta ^ 2 - 4 * ag * answer2)) / (2 * ag)))
         xlc = (vx - a1 - a3 * answer1) / (a2 + a4 * answer1)
         ylc = answer1
 
@@ -440,7 +440,7 @@ Public Class PlotterQuad
         nx = nx / Math.Sqrt(nx ^ 2 + ny ^ 2)
         ny = ny / Math.Sqrt(nx ^ 2 + ny ^ 2)
         ' Acos alone gives 0 to pi; the sign of ny carries theta into the lower half-plane.
-        theta = Math.Sign(ny) * Math.Acos(nx)
+        theta = If(ny < 0, -1, 1) * Math.Acos(nx)
 
         'populate the transformation matrix lamda
         ReDim lamda(2, 1)
@@ -592,8 +592,10 @@ Public Class PlotterQuad
 
             pgb.SurroundColors = b
             g.FillPath(pgb, p)
+            pgb.Dispose()
         Catch e As Exception
         End Try
+        p.Dispose()
 
     End Sub
     Sub PlotDy(ByVal Myxo, ByVal Myyo, ByVal Myg, ByVal Sclp, ByVal g, ByVal dymin, ByVal dymax)
@@ -626,8 +628,10 @@ Public Class PlotterQuad
 
             pgb.SurroundColors = b
             g.FillPath(pgb, p)
+            pgb.Dispose()
         Catch e As Exception
         End Try
+        p.Dispose()
 
     End Sub
     Sub PlotDz(ByVal Myxo, ByVal Myyo, ByVal Myg, ByVal Sclp, ByVal g, ByVal dzmin, ByVal dzmax)
@@ -660,8 +664,10 @@ Public Class PlotterQuad
 
             pgb.SurroundColors = b
             g.FillPath(pgb, p)
+            pgb.Dispose()
         Catch e As Exception
         End Try
+        p.Dispose()
 
     End Sub
     Sub PlotS11(ByVal Myxo, ByVal Myyo, ByVal Myg, ByVal Sclp, ByVal g, ByVal S11min, ByVal S11max)
@@ -695,8 +701,10 @@ Public Class PlotterQuad
             pgb.SurroundColors = b
 
             g.FillPath(pgb, p)
+            pgb.Dispose()
         Catch e As Exception
         End Try
+        p.Dispose()
 
     End Sub
     Sub PlotS22(ByVal Myxo, ByVal Myyo, ByVal Myg, ByVal Sclp, ByVal g, ByVal Smin, ByVal Smax)
@@ -729,8 +737,10 @@ Public Class PlotterQuad
 
             pgb.SurroundColors = b
             g.FillPath(pgb, p)
+            pgb.Dispose()
         Catch e As Exception
         End Try
+        p.Dispose()
 
     End Sub
     Sub PlotS12(ByVal Myxo, ByVal Myyo, ByVal Myg, ByVal Sclp, ByVal g, ByVal Smin, ByVal Smax)
@@ -763,8 +773,10 @@ Public Class PlotterQuad
 
             pgb.SurroundColors = b
             g.FillPath(pgb, p)
+            pgb.Dispose()
         Catch e As Exception
         End Try
+        p.Dispose()
 
     End Sub
 
@@ -799,8 +811,10 @@ Public Class PlotterQuad
             pgb.SurroundColors = b
 
             g.FillPath(pgb, p)
+            pgb.Dispose()
         Catch e As Exception
         End Try
+        p.Dispose()
 
     End Sub
     Sub Plotm22(ByVal Myxo, ByVal Myyo, ByVal Myg, ByVal Sclp, ByVal g, ByVal Smin, ByVal Smax)
@@ -834,8 +848,10 @@ Public Class PlotterQuad
             pgb.SurroundColors = b
 
             g.FillPath(pgb, p)
+            pgb.Dispose()
         Catch e As Exception
         End Try
+        p.Dispose()
 
     End Sub
     Sub Plotm12(ByVal Myxo, ByVal Myyo, ByVal Myg, ByVal Sclp, ByVal g, ByVal Smin, ByVal Smax)
@@ -869,8 +885,10 @@ Public Class PlotterQuad
             pgb.SurroundColors = b
 
             g.FillPath(pgb, p)
+            pgb.Dispose()
         Catch e As Exception
         End Try
+        p.Dispose()
 
     End Sub
 
@@ -905,8 +923,10 @@ Public Class PlotterQuad
             pgb.SurroundColors = b
 
             g.FillPath(pgb, p)
+            pgb.Dispose()
         Catch e As Exception
         End Try
+        p.Dispose()
 
     End Sub
     Sub PlotQ2(ByVal Myxo, ByVal Myyo, ByVal Myg, ByVal Sclp, ByVal g, ByVal Smin, ByVal Smax)
@@ -939,8 +959,10 @@ Public Class PlotterQuad
 
             pgb.SurroundColors = b
             g.FillPath(pgb, p)
+            pgb.Dispose()
         Catch e As Exception
         End Try
+        p.Dispose()
 
     End Sub
 
@@ -974,8 +996,10 @@ Public Class PlotterQuad
 
             pgb.SurroundColors = b
             g.FillPath(pgb, p)
+            pgb.Dispose()
         Catch e As Exception
         End Try
+        p.Dispose()
 
     End Sub
 
