@@ -27,19 +27,20 @@ Public Class ProjectData_DS
         ' Add any initialization after the InitializeComponent() call.
         InitFormLocale()
 
-        ' The Italian list has no fourth "Corner" entry.
+        ' The Italian list is rebuilt here with the same four entries, including "Corner".
         If LangNumber = 1 Then
             CBX_Shape.Items.Clear()
             CBX_Shape.Items.Add("Scavo illimitato (2D)")
             CBX_Shape.Items.Add("Scavo rettangolare")
             CBX_Shape.Items.Add("Pozzo circolare")
+            CBX_Shape.Items.Add("Scavo ad angolo")
         End If
 
         nSectionCur = nSectionCur1
         nSection = nSectionCur1
         ' From here nSectionCur holds the index returned by GetMyDSparent, while nSection and
-        ' nSectionCur1 keep the index passed in. Units, limits, wall geometry, boring, right wall
-        ' and angle are read from nSectionCur. Name, link settings, shape and excavation length
+        ' nSectionCur1 keep the index passed in. Units, limits, wall geometry, boring, right wall,
+        ' angle, shape and excavation length are read from nSectionCur. Name and link settings
         ' are read from nSectionCur1.
         nSectionCur = GetMyDSparent(Project3D.DesignSections, nSectionCur)
         '
@@ -113,6 +114,8 @@ Public Class ProjectData_DS
                     If MsgBox(msgstr, MsgBoxStyle.YesNo, Title) = MsgBoxResult.Yes Then
                         Project3D.DesignSections(nSectionCur).Remove2ndWall(nSectionCur, Project3D)
                         Project3D.DesignSections(nSectionCur1).Remove2ndWall(nSectionCur, Project3D)
+                    Else
+                        CBX_Shape.SelectedIndex = myShape
                     End If
                 End If
             End If
@@ -347,16 +350,15 @@ Public Class ProjectData_DS
 
         '
         Try
-            ' An unknown ShapeType falls back to 0. This includes 3 ("Corner") when the Italian
-            ' list has only three items. Setting the index also fires
+            ' An unknown ShapeType falls back to 0. Setting the index also fires
             ' CBX_Shape_SelectedIndexChanged, which shows or hides the length panel.
-            CBX_Shape.SelectedIndex = Project3D.DesignSections(nSectionCur1).ShapeType
+            CBX_Shape.SelectedIndex = Project3D.DesignSections(nSectionCur).ShapeType
         Catch ex As Exception
             CBX_Shape.SelectedIndex = 0
         End Try
 
 
-        TXT_ExcavationLength.Text = Project3D.DesignSections(nSectionCur1).ExcavationLength
+        TXT_ExcavationLength.Text = Project3D.DesignSections(nSectionCur).ExcavationLength
 
     End Sub
 
@@ -533,13 +535,13 @@ Public Class ProjectData_DS
     End Sub
     Private Sub TXT_Xleft_Validating(sender As Object, e As ComponentModel.CancelEventArgs) Handles TXT_Left.Validating
         Dim value As Double
-        ' The left limit is the wall X minus 10, or minus 2 when the project-wide unit system is
-        ' not English. When RB_Metric is checked, the limit is minus 5 instead. For example,
+        ' The left limit is the wall X minus 10, or minus 2 when the unit system shown in the form
+        ' is not English. When RB_Metric is checked, the limit is minus 5 instead. For example,
         ' English with wall X = 0 accepts -10 and rejects -5.
         Dim curLimit As Double = -10 + Project3D.DesignSections(nSectionCur).Staging(0).MyWall.X
 
         Try
-            If Project3D.GeneralInfo.UnitSystem > 1 Then
+            If tempU > 1 Then
                 curLimit = -2 + Project3D.DesignSections(nSectionCur).Staging(0).MyWall.X
             End If
             ValidateNumber(sender)
@@ -569,7 +571,7 @@ Public Class ProjectData_DS
         Dim value As Double
         Dim curLimit As Double = -20
         ' The right limit is wall X + W + 6, measured from the second wall when a right wall is
-        ' used, and + 1.5 under RB_Metric. For example, X = 0 and W = 2 require at least 8. Equal
+        ' used, and + 1.5 under any metric system. For example, X = 0 and W = 2 require at least 8. Equal
         ' values pass.
         curLimit = 6 + Project3D.DesignSections(nSectionCur).Staging(0).MyWall.X + Project3D.DesignSections(nSectionCur).Staging(0).MyWall.W
         Try
@@ -578,7 +580,7 @@ Public Class ProjectData_DS
             If Project3D.DesignSections(nSectionCur).UseRightWall Then
                 curLimit = 6 + Project3D.DesignSections(nSectionCur).Staging(1).MyWall.X + Project3D.DesignSections(nSectionCur).Staging(1).MyWall.W
             End If
-            If RB_Metric.Checked = True Then
+            If tempU > 1 Then
                 curLimit = 1.5 + Project3D.DesignSections(nSectionCur).Staging(0).MyWall.X + Project3D.DesignSections(nSectionCur).Staging(0).MyWall.W
                 If Project3D.DesignSections(nSectionCur).UseRightWall Then
                     curLimit = 1.5 + Project3D.DesignSections(nSectionCur).Staging(1).MyWall.X + Project3D.DesignSections(nSectionCur).Staging(1).MyWall.W
@@ -699,6 +701,21 @@ Public Class ProjectData_DS
                 Throw New Exception(msg)
             End If
 
+        Catch ex As Exception
+            e.Cancel = True
+            ErrorProvider1.SetError(sender, ex.Message)
+        End Try
+    End Sub
+
+    Private Sub TXT_ExcavationLength_Validated(sender As Object, e As EventArgs) Handles TXT_ExcavationLength.Validated
+        ErrorProvider1.SetError(sender, "")
+    End Sub
+
+    Private Sub TXT_ExcavationLength_Validating(sender As Object, e As ComponentModel.CancelEventArgs) Handles TXT_ExcavationLength.Validating
+        Try
+            If Not IsNumeric(sender.Text) Then
+                Throw New Exception("Enter a numeric value")
+            End If
         Catch ex As Exception
             e.Cancel = True
             ErrorProvider1.SetError(sender, ex.Message)
@@ -857,6 +874,7 @@ Public Class ProjectData_DS
             Dim TopDS As Integer = Project3D.DesignSections.GetUpperBound(0)
             Dim x As Integer = CBX_BaseDS.SelectedIndex
             Dim msg As String
+            If x < 0 Then Exit Sub
             '
             If Project3D.DesignSections(x).LinkToDesignSection = True Then
                 msg = "The selected design section " & x & ": " & Project3D.DesignSections(x).Name & vbNewLine
