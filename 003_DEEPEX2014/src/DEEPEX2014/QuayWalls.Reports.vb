@@ -486,7 +486,7 @@ Partial Module Reports
                         'torque method
                         R1.addLines(0, "Torque rating method used for calculating the geotechnical capacity of this helical anchor.", SECTION_TEXT_FONT)
                         R1.addLines(0, "Torque rating (by Manufacturer) = " & Math.Round(Project3D.HelicalAnchors(V).TorqueRating, 3) & " " & Project3D.GeneralInfo.UnitM, SECTION_TEXT_FONT)
-                        R1.addLines(0, "Torque installation factor kT = " & Math.Round(Project3D.HelicalAnchors(V).kT, 3) & "/" & Project3D.GeneralInfo.UnitF, SECTION_TEXT_FONT)
+                        R1.addLines(0, "Torque installation factor kT = " & Math.Round(Project3D.HelicalAnchors(V).kT, 3) & "/" & Project3D.GeneralInfo.UnitL, SECTION_TEXT_FONT)
                         ' FSgeo is read from the anchor's MyTB, not from the helical anchor
                         ' itself. The same holds for IsPressured and Pressure below.
                         R1.addLines(0, "Geotechnical safety factor (when a design approach is not used) FSgeo= " & Math.Round(Project3D.HelicalAnchors(V).MyTB.FSgeo, 3), SECTION_TEXT_FONT)
