@@ -229,7 +229,7 @@ Public Class ReportTemplate
                     Next
 
                 ' This reader also restores the cover option and the quick section description.
-                ' readXMLString does not.
+                ' readXMLString does too.
                 Case "OptionIncludeDesignSectionCover"
                     OptionIncludeDesignSectionCover = CBool(n.InnerText)
 
@@ -244,6 +244,15 @@ Public Class ReportTemplate
 
                 Case "QuickDesignSectionDescription"
                     QuickDesignSectionDescription = n.InnerText
+
+                Case "ConvertImagesToJPG"
+                    ConvertImagesToJPG = CBool(n.InnerText)
+
+                Case "CompressImages"
+                    CompressImages = CBool(n.InnerText)
+
+                Case "PDFimageQualityMode"
+                    PDFimageQualityMode = CInt(n.InnerText)
 
                 Case "StageGraphs"
                     For Each sn As XmlNode In n.ChildNodes
@@ -391,6 +400,25 @@ Public Class ReportTemplate
                             ' CBool is looser than the text comparison used for the other flags.
                             ' It also accepts "true" and numbers, and it throws on other text.
                             UseBasicTemplate = CBool(reader.Value)
+                        Case "OptionIncludeDesignSectionCover"
+                            reader.Read()
+                            OptionIncludeDesignSectionCover = CBool(reader.Value)
+                        Case "QuickDesignSectionDescription"
+                            If reader.IsEmptyElement Then
+                                QuickDesignSectionDescription = ""
+                            Else
+                                reader.Read()
+                                QuickDesignSectionDescription = reader.Value
+                            End If
+                        Case "ConvertImagesToJPG"
+                            reader.Read()
+                            ConvertImagesToJPG = CBool(reader.Value)
+                        Case "CompressImages"
+                            reader.Read()
+                            CompressImages = CBool(reader.Value)
+                        Case "PDFimageQualityMode"
+                            reader.Read()
+                            PDFimageQualityMode = CInt(reader.Value)
                         Case "StageGraph"
                             Dim index As Integer
                             If stageGraphs Is Nothing Then
@@ -417,8 +445,12 @@ Public Class ReportTemplate
                                         reader.Read()
                                         stageGraphs(index).title = reader.Value
                                     ElseIf reader.Name = "Descr" Then
-                                        reader.Read()
-                                        stageGraphs(index).descr = reader.Value
+                                        If reader.IsEmptyElement Then
+                                            stageGraphs(index).descr = ""
+                                        Else
+                                            reader.Read()
+                                            stageGraphs(index).descr = reader.Value
+                                        End If
                                     ElseIf reader.Name = "Curve" Then
                                         reader.Read()
                                         Dim cv As Integer
