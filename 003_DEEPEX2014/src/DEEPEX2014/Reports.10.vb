@@ -194,8 +194,9 @@ Partial Module Reports
                 myColsWidths(0) = 80
                 myColsWidths(1) = 80
                 myColsWidths(2) = 80
+                If Show_AnglePlane Then myColsWidths(5) = 120
                 ' Takes fields 0..8 for every row, matching the 9 widths above: the first three
-                ' are 80 and the rest 60.
+                ' are 80, the angle column is 120 when plane angles are shown, and the rest 60.
                 Dim mytable(,) As String = Reports.Utils.getSubArray(myDataStr, 0, 0, 9, RowCount)
                 report.addText(0, "Basic information for supports", MyFontLarge)
 
@@ -362,6 +363,7 @@ Partial Module Reports
             If VersionIsExtendedDEMO Then
                 DrawDeepEX2D.DrawExtendedModeNote(GRP, ds.GlobalXY, 0, 50, ds.ProjectInfo, 25)
             End If
+            GRP.Dispose()
 
 
             Show_Envelopes = myEnvelopes
