@@ -78,6 +78,7 @@ Partial Module Reports
 
 
             Catch ex As Exception
+                System.Diagnostics.Trace.TraceError(ex.ToString())
                 Return Nothing
             End Try
         End Function
@@ -147,6 +148,7 @@ Partial Module Reports
                 Return RB.getReport
 
             Catch ex As Exception
+                System.Diagnostics.Trace.TraceError(ex.ToString())
                 Return Nothing
             End Try
         End Function
@@ -254,6 +256,7 @@ Partial Module Reports
                 RB.addLines(0, ReportContent.getBlock("Slabs", "legend"), SubReport.SECTION_TEXT_FONT)
                 Return RB.getReport
             Catch ex As Exception
+                System.Diagnostics.Trace.TraceError(ex.ToString())
                 Return Nothing
             End Try
         End Function
