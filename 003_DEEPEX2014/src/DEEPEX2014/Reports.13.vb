@@ -242,7 +242,10 @@ Partial Module Reports
 
                         ' Shrinks the 900 px drawing back to myImageSize, for example 900 x 444
                         ' back to 750 x 370.
+                        g.Dispose()
+                        Dim bmFull As Bitmap = bm
                         bm = Mod_Math.ResizeImage(bm, myImageSize, True)
+                        If bmFull IsNot bm Then bmFull.Dispose()
                         xtraReportBuilder.addImage(0, bm)
                         Dim graphText As String = ""
                         ' The stage name comes from wall 0. vNum is the zero-based stage index.
@@ -362,6 +365,7 @@ Partial Module Reports
                         tableStages(0, v + 2) = "Stage " & v.ToString
 
                         ' Springs takes precedence when both analysis types are set.
+                        sStr = ""
                         If myDS.UseSprings Then sStr = "Springs" Else If myDS.UseConventional Then sStr = "Conventional"
                         ' Drainage suffix: 0 gives -DR, 1 gives -U and 2 gives -Up. Any other
                         ' value adds no suffix.
