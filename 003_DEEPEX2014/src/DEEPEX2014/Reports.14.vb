@@ -143,6 +143,9 @@ Partial Module Reports
                     MOD_DrawDeepEX2D.ShowAxes = False
                     MOD_DrawDeepEX2D.ShowGrid = False
                     MOD_DrawDeepEX2D.ShowResultLegend = False
+                    Dim b3 As Bitmap = Nothing
+                    Dim g3 As Graphics = Nothing
+                    Try
                     ' The flag array has one entry per result kind, indexed by the MyResults
                     ' values. Dim a(MaxY) gives MaxY + 1 entries, all False, up to the last index
                     ' of DrawMyResults.
@@ -164,8 +167,8 @@ Partial Module Reports
                     ' are declared once and shared by both calls.
                     DrawDeepEX2D.UpdateExcavationStages(Project3D, ds, g, w2, h2, ds.MyInfo, ds.GlobalXY, i, XoGen, ZoGen - 50, ShowInfoOnSideInReports, ShowAssumptionsOnBottomReports, False, a, dsIndex, tx, ty, th, False, -1, -1)
                     '*** ADD Section sketch with results and global envelopes (no dimensions)
-                    Dim b3 As New Bitmap(W, H)
-                    Dim g3 As Graphics = Graphics.FromImage(b3)
+                    b3 = New Bitmap(W, H)
+                    g3 = Graphics.FromImage(b3)
                     g3.Clear(Color.White)
                     ' The array a is reused from the first sketch, so flags not reset here stay on
                     ' in the second sketch. Development, Strut and TrenchMember carry over this
@@ -197,6 +200,7 @@ done2:
                     ' after th, which selects the global-envelope drawing.
                     DrawDeepEX2D.UpdateExcavationStages(Project3D, ds, g3, w2, h2, ds.MyInfo, ds.GlobalXY, i, XoGen, ZoGen - 50, ShowInfoOnSideInReports, ShowAssumptionsOnBottomReports, False, a, dsIndex, tx, ty, th, True, -1, -1)
 
+                    Finally
                     MOD_DrawDeepEX2D.Show_Soil_CF = Show_Soil_CF
                     MOD_DrawDeepEX2D.Show_XY = Show_XY
                     MOD_DrawDeepEX2D.Show_MinMax = Show_MinMax
@@ -231,18 +235,25 @@ done2:
                     MOD_DrawDeepEX2D.ShowAxes = ShowAxes
                     MOD_DrawDeepEX2D.ShowGrid = ShowGrid
                     MOD_DrawDeepEX2D.ShowResultLegend = ShowResultLegend
+                    End Try
 
 
                     ' The image is resized to Sz first and then turned 270 degrees clockwise, so
                     ' it is placed on the page as 600 wide by 800 tall.
+                    g.Dispose()
+                    g3.Dispose()
+                    Dim b0 As Bitmap = b
                     b = Mod_Math.ResizeImage(b, Sz, True)
+                    If b IsNot b0 Then b0.Dispose()
                     b.RotateFlip(RotateFlipType.Rotate270FlipNone)
 
                     re.addImage(XtraReportBuilder.ImageAlignment.LEFT, b)
                     ' SECTION_TITLE_LEFT is reused here as the vertical gap between the two
                     ' sketches.
                     re.addSpace(SECTION_TITLE_LEFT)
+                    Dim b30 As Bitmap = b3
                     b3 = Mod_Math.ResizeImage(b3, Sz, True)
+                    If b3 IsNot b30 Then b30.Dispose()
                     b3.RotateFlip(RotateFlipType.Rotate270FlipNone)
                     re.addImage(XtraReportBuilder.ImageAlignment.LEFT, b3)
                 Else
@@ -253,10 +264,10 @@ done2:
                 ' it is empty.
                 Return re.getReport
             Catch ex As Exception
-
+                System.Diagnostics.Debug.WriteLine(ex.ToString())
             End Try
 
-            ' Any exception in building the report is swallowed, and the caller gets Nothing
+            ' Any exception in building the report is written to the debug output, and the caller gets Nothing
             ' instead of a report. Callers must handle a Nothing result.
             Return Nothing
         End Function
@@ -356,6 +367,7 @@ done2:
                     ' Unlike the full-size sketches, these single-result images show the result
                     ' legend.
                     MOD_DrawDeepEX2D.ShowResultLegend = True
+                    Try
                     MaxY = MOD_DrawDeepEX2D.DrawMyResults.GetUpperBound(0)
 
                     ' The order of this list sets the order of the images in the report. Each
@@ -392,12 +404,16 @@ done2:
                         DrawDeepEX2D.UpdateExcavationStages(Project3D, ds, g, W, H, ds.MyInfo, ds.GlobalXY, i, XoGen, 15, ShowInfoOnSideInReports, ShowAssumptionsOnBottomReports, False, a, dsIndex, tx, ty, th, False, 10, -1)
                         ' W and H were already scaled by SCL, so this brings each image back to
                         ' 700x400.
+                        Dim b0 As Bitmap = b
                         b = Mod_Math.ResizeImage(b, Sz, True)
+                        g.Dispose()
+                        If b IsNot b0 Then b0.Dispose()
 
                         re.addImage(XtraReportBuilder.ImageAlignment.LEFT, b)
                         re.addSpace(6)
                     Next
 
+                    Finally
                     MOD_DrawDeepEX2D.Show_Soil_CF = Show_Soil_CF
                     MOD_DrawDeepEX2D.Show_XY = Show_XY
                     MOD_DrawDeepEX2D.Show_MinMax = Show_MinMax
@@ -432,6 +448,7 @@ done2:
                     MOD_DrawDeepEX2D.ShowAxes = ShowAxes
                     MOD_DrawDeepEX2D.ShowGrid = ShowGrid
                     MOD_DrawDeepEX2D.ShowResultLegend = ShowResultLegend
+                    End Try
 
 
                 Else
@@ -440,7 +457,7 @@ done2:
 
                 Return re.getReport
             Catch ex As Exception
-
+                System.Diagnostics.Debug.WriteLine(ex.ToString())
             End Try
 
             Return Nothing
