@@ -90,7 +90,7 @@ Partial Module Reports
 
                 Dim bmp As New Bitmap(ImageEndHeight, ImageEndWidth)
                 bmp.SetResolution(ImageEndDPI, ImageEndDPI)
-                Dim g As Graphics = Graphics.FromImage(bmp)
+                Using g As Graphics = Graphics.FromImage(bmp)
                 ' This wraps the bitmap's Graphics so the stage sketch routine draws into the
                 ' image as if onto a printed page.
                 Dim e As New Printing.PrintPageEventArgs(g, New Rectangle(0, 0, 622, 350), New Rectangle(0, 0, 622, 350), Nothing)
@@ -115,6 +115,7 @@ Partial Module Reports
 
                     End If
                 Next
+                End Using
 
                 ' Puts back the flags saved above.
                 For i As Integer = 0 To DrawMyResults.GetUpperBound(0)
