@@ -108,6 +108,7 @@ Partial Module Reports
                 Catch ex As Exception
 
                 End Try
+                grf.Dispose() : pL.Dispose() : f.Dispose() : fz.Dispose() : fb.Dispose()
 
                 If isPhysicalObject = True Then
                     ' For a placed wall the index comes from the design section's
@@ -859,9 +860,9 @@ Partial Module Reports
                             REP.addLine(0, "Timber sheet pile thickness = " & Math.Round(wall.W * MOD_3D_Project.Project3D.GeneralInfo.ConvLD, MOD_3D_Project.Project3D.GeneralInfo.RoundDX) & MOD_3D_Project.Project3D.GeneralInfo.UnitD, SECTION_TEXT_FONT)
                         End If
 
-                    ' Type 11 takes its label and table from wall.CorrugatedSheet. Type 12 has no
+                    ' Type 12 takes its label and table from wall.CorrugatedSheet. Type 11 has no
                     ' case here and gets no table.
-                    Case 11 '  'vinyl sheet pile
+                    Case 12 '  CORRUGATED PLATE
                         REP.addLine(0, "Corrugated sheeting: " & wall.CorrugatedSheet.Name, SECTION_TEXT_FONT)
                         ' The column count comes from GenerateTable. All widths are 60 except the
                         ' first two, which are 120. The table needs at least two columns, or
