@@ -30,6 +30,7 @@ Partial Module Reports
                 '___________________________________________________________________
                 '   
 
+                Dim legendWalls As Wall() = Project3D.WallSections
                 If sections And Project3D.WallSections IsNot Nothing Or Not sections Then
                     ' wall data
 
@@ -48,6 +49,7 @@ Partial Module Reports
                         Next
                     Else
                         Dim nW = Project3D.DesignSections(dsIndex).GetNumberOfWalls()
+                        Dim dsWalls As New System.Collections.Generic.List(Of Wall)
                         ' The bound is inclusive: indexes 0 through nW are each rendered, nW + 1
                         ' walls in all.
                         For i = 0 To nW
@@ -55,23 +57,25 @@ Partial Module Reports
                             ' Walls flagged to use an RT_Wall get the retaining-wall sketch
                             ' instead of the usual section sub-report.
                             If Not Project3D.DesignSections(dsIndex).UseRT_Wall(i) Then
-                                R.addSubreport(0, wallSection(Project3D.DesignSections(dsIndex).GetWallSection(i, Project3D), dsIndex, i, True, Project3D.DesignSections(dsIndex).Staging(i).MyWall, useInfoRectInSketchesB))
+                                Dim dsWall As Wall = Project3D.DesignSections(dsIndex).GetWallSection(i, Project3D)
+                                dsWalls.Add(dsWall)
+                                R.addSubreport(0, wallSection(dsWall, dsIndex, i, True, Project3D.DesignSections(dsIndex).Staging(i).MyWall, useInfoRectInSketchesB))
                             Else
                                 R.addSubreport(0, RTwallSection(Project3D.DesignSections(dsIndex).Staging(i).RT_Wal, dsIndex, i, True))
                             End If
                         Next
+                        legendWalls = dsWalls.ToArray()
                     End If
 
 
                     ' add legend
                     R.addLines(0, ReportContent.getBlock("WallSections", "legend"), SECTION_TEXT_FONT)
-                    ' These checks always read Project3D.WallSections, even when walls come from a
-                    ' design section. If it is Nothing, For Each throws, each helper's Catch
-                    ' returns True, and every legend below is printed.
-                    Dim WUsesSheetPiling As Boolean = WallsUseSheetPiling(Project3D.WallSections)
-                    Dim WUsesSteelBeam As Boolean = WallsUseSteelBeam(Project3D.WallSections)
-                    Dim WUsesRebar As Boolean = WallsUseReinforcement(Project3D.WallSections)
-                    Dim WUsesConcreteMat As Boolean = WallsUseConcreteMat(Project3D.WallSections)
+                    ' These checks read the walls shown above: Project3D.WallSections, or the
+                    ' design section's walls when walls come from a design section.
+                    Dim WUsesSheetPiling As Boolean = WallsUseSheetPiling(legendWalls)
+                    Dim WUsesSteelBeam As Boolean = WallsUseSteelBeam(legendWalls)
+                    Dim WUsesRebar As Boolean = WallsUseReinforcement(legendWalls)
+                    Dim WUsesConcreteMat As Boolean = WallsUseConcreteMat(legendWalls)
 
                     If WUsesSheetPiling Then
                         R.addLines(0, ReportContent.getBlock("WallSectionsSheeting", "legend"), SECTION_TEXT_FONT)
@@ -189,6 +193,11 @@ Partial Module Reports
 
                     Catch ex As Exception
                     End Try
+
+                    g.Dispose()
+                    pen.Dispose()
+                    fnt.Dispose()
+                    fnt2.Dispose()
 
                     ' sketch drawing
                     R.addImage(0, mf, 622, hei, DevExpress.XtraPrinting.ImageSizeMode.Normal)
