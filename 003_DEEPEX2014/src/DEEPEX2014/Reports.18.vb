@@ -128,6 +128,8 @@ Partial Module Reports
                     Else
                         R.addImage(0, B)
                     End If
+                    G1.Dispose()
+                    FRM.Dispose()
                     R.addSpace(2)
 
                     '''WALLS
@@ -156,7 +158,7 @@ Partial Module Reports
 
                             FRM.graph.checkBox1.Checked = True
 
-                            FRM.graph.Width = H
+                            FRM.graph.Width = W
                             FRM.graph.Height = H2
                             FRM.graph.GraphControl.Width = FRM.graph.Width
                             FRM.graph.GraphControl.Height = FRM.graph.Height
@@ -183,6 +185,8 @@ Partial Module Reports
                             End If
 
 
+                            G1.Dispose()
+                            FRM.Dispose()
                         Next ws
                     End If
 
@@ -264,6 +268,7 @@ Partial Module Reports
                         End If
 
 
+                        G1.Dispose()
                         R.addSpace(SECTION_TITLE_LEFT)
 
                     End If
@@ -350,6 +355,7 @@ Partial Module Reports
                     End If
 
 
+                    G1.Dispose()
                     R.addSpace(SECTION_TITLE_LEFT)
 
                 Next
