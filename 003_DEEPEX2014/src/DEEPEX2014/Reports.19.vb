@@ -77,6 +77,7 @@ Partial Module Reports
                     gr.FillRectangle(Brushes.White, 0, 0, 3, diag.graph.GraphControl.Height)
                     gr.FillRectangle(Brushes.White, 0, diag.graph.GraphControl.Height - 2, diag.graph.GraphControl.Width, diag.graph.GraphControl.Height)
                     gr.FillRectangle(Brushes.White, diag.graph.GraphControl.Width - 2, 0, diag.graph.GraphControl.Width, diag.graph.GraphControl.Height)
+                    gr.Dispose()
 
                     ' With walls present, the label names the wall and a stage. With zero walls,
                     ' it shows only the section index. The date is the date the report was built.
@@ -85,7 +86,7 @@ Partial Module Reports
                         If ds.GetNumberOfWalls > 0 Then
 
                             repMan.addImage(0, Utils.insertInfoRectangle(
-                            img, "DS: " & dsIndex & " (wall " & i & ")" & vbNewLine & "" & Project3D.DesignSections(dsIndex).Staging(wallIndex).S(stgIndex).Name,
+                            img, "DS: " & dsIndex & " (wall " & i & ")" & vbNewLine & "" & Project3D.DesignSections(dsIndex).Staging(i).S(stgIndex).Name,
                             Project3D.GeneralInfo.Engineer, Project3D.GeneralInfo.Company, Utils.infoRectOwner(), Utils.infoRectVersion(),
                             projName, System.DateTime.Now.ToShortDateString(),
                             OptUseBasicInfo, ReportContent.getImage("StageGraphs", "logo")))
@@ -110,6 +111,8 @@ Partial Module Reports
 
                 Next
 
+                diag.Dispose()
+
                 CloughDX_Basal = repMan.getReport()
 
             Catch ex As Exception
@@ -127,12 +130,11 @@ Partial Module Reports
 
                 ' The index shown is zero-based, as passed in by footings().
                 repMan.addLine(16, strings.SelectSingleNode("Str269").InnerText & index & ": " & load.Name, TABLE_TITLE_FONT)
-                ' Every length shares the project length unit. y and By are rounded to whole
-                ' numbers, and the rest to 3 decimals.
+                ' Every length shares the project length unit and is rounded to 3 decimals.
                 repMan.addLine(0, "x = " & Math.Round(load.x, 3) & " " & Project3D.GeneralInfo.UnitL &
-                               ", y = " & Math.Round(load.y) & " " & Project3D.GeneralInfo.UnitL &
+                               ", y = " & Math.Round(load.y, 3) & " " & Project3D.GeneralInfo.UnitL &
                                ", " & strings.SelectSingleNode("Str270").InnerText & " Bx = " & Math.Round(load.Bx, 3) & " " & Project3D.GeneralInfo.UnitL &
-                               " By = " & Math.Round(load.By) & " " & Project3D.GeneralInfo.UnitL &
+                               " By = " & Math.Round(load.By, 3) & " " & Project3D.GeneralInfo.UnitL &
                                ", " & strings.SelectSingleNode("Str271").InnerText & Math.Round(load.T, 3) & " " & Project3D.GeneralInfo.UnitL &
                                ", " & strings.SelectSingleNode("Str272").InnerText & Math.Round(load.L, 3) & " " & Project3D.GeneralInfo.UnitL, SECTION_TEXT_FONT)
                 repMan.addLine(0, strings.SelectSingleNode("Str273").InnerText & "Dx = " & Math.Round(load.Dx, 3) & " " & Project3D.GeneralInfo.UnitL &
