@@ -89,7 +89,7 @@ Partial Module Reports
                     data(0, i + 2) = IIf(load.IsTandem(i), trues, falses)
                     data(1, i + 2) = CStr(load.AxleLoad(i))
                     data(2, i + 2) = CStr(load.AxleWidth(i))
-                    data(3, i + 2) = CStr(load.AxleLoad(i))
+                    data(3, i + 2) = CStr(load.AxleOffset(i))
                 Next
 
                 ' The row count has to stay equal to the data array's row dimension, which is
