@@ -49,7 +49,7 @@ Partial Module Reports
                     builder.addLine(0, lstr(405), SECTION_TEXT_FONT)
 
                     builder.addLine(0, lstr(406) & .SlopeSR(0).xL & " " & UnitL & ", " & lstr(407) & .SlopeSR(0).xR & " " & UnitL & ", " & lstr(410) & .SlopeSR(0).nX, SECTION_TEXT_FONT)
-                    builder.addLine(0, lstr(408) & .SlopeSR(0).yT & " " & UnitL & ", " & lstr(409) & .SlopeSR(0).yB & " " & UnitL & ", " & lstr(411) & .SlopeSR(0).nX, SECTION_TEXT_FONT)
+                    builder.addLine(0, lstr(408) & .SlopeSR(0).yT & " " & UnitL & ", " & lstr(409) & .SlopeSR(0).yB & " " & UnitL & ", " & lstr(411) & .SlopeSR(0).nY, SECTION_TEXT_FONT)
 
                     ' The available-resistance note applies only to search types 1 and 3; other
                     ' types skip it even when the flag is set.
@@ -86,7 +86,7 @@ Partial Module Reports
                     End If
 
                     If .SlopeSR(0).IncludePas = True Then
-                        builder.addLine(0, lstr(421) & .SlopeSR(0).A_act & lstr(422), SECTION_TEXT_FONT)
+                        builder.addLine(0, lstr(421) & .SlopeSR(0).A_pas & lstr(422), SECTION_TEXT_FONT)
                     Else
                         builder.addLine(0, lstr(423), SECTION_TEXT_FONT)
                     End If
@@ -180,7 +180,7 @@ Partial Module Reports
                                     builder.addLine(0, lstr(405), SECTION_TEXT_FONT)
 
                                     builder.addLine(0, lstr(406) & .xL & " " & UnitL & ", " & lstr(407) & .xR & " " & UnitL & ", " & lstr(410) & .nX, SECTION_TEXT_FONT)
-                                    builder.addLine(0, lstr(408) & .yT & " " & UnitL & ", " & lstr(409) & .yB & " " & UnitL & ", " & lstr(411) & .nX, SECTION_TEXT_FONT)
+                                    builder.addLine(0, lstr(408) & .yT & " " & UnitL & ", " & lstr(409) & .yB & " " & UnitL & ", " & lstr(411) & .nY, SECTION_TEXT_FONT)
 
                                     If (.Type = 1 Or .Type = 3) Then
                                         If (.UseAvailableNailShearMethod = True) Then
@@ -213,7 +213,7 @@ Partial Module Reports
                                     End If
 
                                     If .IncludePas = True Then
-                                        builder.addLine(0, lstr(421) & .A_act & lstr(422), SECTION_TEXT_FONT)
+                                        builder.addLine(0, lstr(421) & .A_pas & lstr(422), SECTION_TEXT_FONT)
                                     Else
                                         builder.addLine(0, lstr(423), SECTION_TEXT_FONT)
                                     End If
