@@ -128,6 +128,7 @@ Partial Module Reports
                         ' block below. Moved elsewhere, it would draw with the user's flags, or
                         ' leave the report flags in place.
                         DrawDeepEX2D.UpdateExcavationStages(Project3D, DS, myGraphics, 570, 775, DS.MyInfo, DS.GlobalXY, i, XoGen, ZoGen - 50, ShowInfoOnSideInReports, ShowAssumptionsOnBottomReports, True, sdDrawMyResultsArr, dsIndex, 6, 8, 10, False, -1, -1)
+                        myGraphics.Dispose()
 
                         Show_Soil_CF = SoilCF
                         Show_XY = ssXY
@@ -174,6 +175,7 @@ Partial Module Reports
 
                 Return XB.getReport()
             Catch ex As Exception
+                System.Diagnostics.Trace.TraceError(ex.ToString())
                 Return Nothing
             End Try
         End Function
@@ -343,6 +345,7 @@ Partial Module Reports
 
                 Return XB.getReport()
             Catch ex As Exception
+                System.Diagnostics.Trace.TraceError(ex.ToString())
                 Return Nothing
             End Try
         End Function
