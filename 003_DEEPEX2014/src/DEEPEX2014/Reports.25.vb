@@ -34,7 +34,7 @@ Partial Module Reports
                 Dim DS As DesignSection = Project3D.DesignSections(dsIndex)
 
                 ' One bitmap is reused for every graph, and each draw overwrites it.
-                Dim tempPic As New System.Drawing.Bitmap(620, 325)
+                Dim tempPic As New System.Drawing.Bitmap(620, 385)
 
                 Dim label = repo.addLine(SECTION_TITLE_LEFT, 600, "Soil nail result graphs.", SECTION_TITLE_FONT)
                 label.Borders = BorderSide.Bottom : label.BorderWidth = 2
@@ -93,6 +93,8 @@ Partial Module Reports
                             ' graph.Width equals GraphControl.Width here, because both were set to
                             ' 620 above.
                             G.FillRectangle(Brushes.White, graph.Width - 2, 0, graph.GraphControl.Width, graph.GraphControl.Height)
+                            G.Dispose()
+                            graph.Dispose()
 
                             ' The stamped version labels the image with design section, stage,
                             ' nail number, engineer, company and the shortened file name.
