@@ -63,7 +63,7 @@ Partial Module Reports
                 s(2, 0) = "X"
                 s(3, 0) = "Z"
                 s(4, 0) = "Px"
-                s(5, 0) = "Py"
+                s(5, 0) = "Pz"
 
                 s(0, 1) = ""
                 s(1, 1) = Active & "/" & Inactive
