@@ -70,7 +70,7 @@ Partial Module Reports
                 s(0, 0) = "Stage No" : s(1, 0) = "Active" : s(2, 0) = "M" : s(3, 0) = "Favorable"
                 s(0, 1) = "" : s(1, 1) = textActive & "/" & textInactive : s(2, 1) = "(" & Project3D.GeneralInfo.unitM & "/" & Project3D.GeneralInfo.unitL & ")" : s(3, 1) = textActive & "/" & textInactive
                 For n As Integer = 0 To load.IsActive.GetUpperBound(0)
-                    s(0, n + 2) = n.ToString : s(1, n + 2) = IIf(load.IsActive(n), textActive, textInactive) : s(2, n + 2) = load.M(0) : s(3, n + 2) = IIf(load.IsFavorable(n), textActive, textInactive)
+                    s(0, n + 2) = n.ToString : s(1, n + 2) = IIf(load.IsActive(n), textActive, textInactive) : s(2, n + 2) = load.M(n) : s(3, n + 2) = IIf(load.IsFavorable(n), textActive, textInactive)
                 Next
                 ' The row count passed here must equal the second dimension of s, which is
                 ' IsActive.Length + 2.
