@@ -23,7 +23,7 @@ Namespace DEEPEX2014
                     XRB.addSpace(1)
                     If MyW.Auto_Angle Then XRB.addLines(0, lstr(3201), Reports.SubReport.SECTION_TEXT_FONT)
                     Dim Image As New Bitmap(200, 200, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
-                    Dim G As Graphics = Graphics.FromImage(Image)
+                    Using G As Graphics = Graphics.FromImage(Image)
                     Select Case MyW.Type
                         Case 0 'beam
                             If MyW.UseMultipleBeams Then XRB.addLines(0, lstr(3202) & MyW.nBeams & lstr(3203) & Math.Round(MyW.Cclear, Project3D.GeneralInfo.RoundDX) & " " & Project3D.GeneralInfo.UnitD, Reports.SubReport.SECTION_TEXT_FONT)
@@ -69,7 +69,7 @@ Namespace DEEPEX2014
                             XRB.addTable(0, w, st, BorderSide.All, SECTION_TEXT_FONT, 2)
                             XRB.addLines(0, ReportContent.getBlock("Slabs", "legend"), Reports.SubReport.SECTION_TEXT_FONT)
                     End Select
-                    Dim Pen As New Pen(Color.Black, 1)
+                    Using Pen As New Pen(Color.Black, 1)
                     Dim WB As New WaleBeam
                     ' This WaleBeam is used only to draw the section. The 20 degree angle applies
                     ' to beams, and the slab case sets it back to 0.
@@ -120,6 +120,8 @@ Namespace DEEPEX2014
 
                     End Try
                     Return XRB.getReport
+                    End Using
+                    End Using
                 Catch ex As Exception
                     Return Nothing
                 End Try
