@@ -259,6 +259,7 @@ Partial Module Reports
                     X.addLines(0, "Note: Confirm structural capacities with manufacturer latest specifications.", SECTION_TEXT_FONT)
 
                 End If
+                g.Dispose()
 
                 X.addLines(0, " ", SECTION_TEXT_FONT)
                 X.addLines(0, lstr(3229), SECTION_TEXT_FONT)
