@@ -413,6 +413,10 @@ Partial Module Reports
                         Case ReportContent.sectionTypes.RT_FEM_STAGE_PLOTS_MOM_PILE
                             Dim plotIndicator As Integer = 5
                             Dim sectionReport As XtraReport = SubReport.FEMstageSketchesWithResults(dsIndex, plotIndicator)
+                            If sectionReport IsNot Nothing Then
+                                insertReport(report, sectionReport, secCount, False, False)
+                                secCount += 32
+                            End If
 
                         Case ReportContent.sectionTypes.RT_FEM_STAGE_PLOTS_STRESS_PILE
                             Dim plotIndicator As Integer = 6
@@ -1068,6 +1072,10 @@ Partial Module Reports
                         Case ReportContent.sectionTypes.RT_FEM_STAGE_PLOTS_MOM_PILE
                             Dim plotIndicator As Integer = 5
                             Dim sectionReport As XtraReport = SubReport.FEMstageSketchesWithResults(dsIndex, plotIndicator)
+                            If sectionReport IsNot Nothing Then
+                                insertReport(report, sectionReport, secCount, False, False)
+                                secCount += 32
+                            End If
 
                         Case ReportContent.sectionTypes.RT_FEM_STAGE_PLOTS_STRESS_PILE
                             Dim plotIndicator As Integer = 6
