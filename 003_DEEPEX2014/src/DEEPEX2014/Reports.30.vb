@@ -172,6 +172,9 @@ Partial Module Reports
 
             Catch ex As Exception
                 HeelBlockReport = Nothing
+            Finally
+                If gr IsNot Nothing Then gr.Dispose()
+                If xx IsNot Nothing Then xx.Dispose()
             End Try
         End Function
 
@@ -589,6 +592,7 @@ Partial Module Reports
                         MyFilters(3) = True 'buttressed walls with elementary structures
                         MyFilters(28) = True  '  insert resultant
                         Frame3D_InsertPlan(ni, G1, DeltaX, DeltaY, li, MyFilters, False, Project3D_Deep.Show_3D_StructuralSections, Project3D)
+                        G1.Dispose()
 
                         ' Rotating by 270 degrees turns the 800x650 drawing into a 650x800 image.
                         img.RotateFlip(RotateFlipType.Rotate270FlipNone)
