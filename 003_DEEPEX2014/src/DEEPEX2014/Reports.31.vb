@@ -54,6 +54,7 @@ Partial Friend Module Reports
         Public Shared Function Frame3D_TableSummaryReport(ByRef DS As MOD_DesignSectionClass.DesignSection) As DevExpress.XtraReports.UI.XtraReport
             Dim R As XtraReport
             Dim RB As New XtraReportBuilder
+            Dim CF As Boolean = MOD_DrawDeepEX2D.Show_Dimensions
             Try
 
                 RB.addLine(SECTION_TITLE_LEFT, "Result summary for 3D Frame analysis", SECTION_TITLE_FONT)
@@ -142,7 +143,7 @@ Partial Friend Module Reports
 
                 ' The dimension flag is saved, forced on for the plan images, and put back after
                 ' the loop.
-                Dim CF As Boolean = MOD_DrawDeepEX2D.Show_Dimensions
+                CF = MOD_DrawDeepEX2D.Show_Dimensions
 
                 MOD_DrawDeepEX2D.Show_Dimensions = True
 
@@ -169,6 +170,7 @@ Partial Friend Module Reports
                     g.Clear(Color.White)
 
                     Frame3D_InsertPlan(K, g, MyPageHeight, MyPageWidth, itemIndex, MyDrawResults, True, MOD_3D_Project.Project3D_Deep.Show_3D_StructuralSections, MOD_3D_Project.Project3D)
+                    g.Dispose()
 
                     ' Rotation has to happen after drawing and before the info rectangle is added,
                     ' so that the stamp sits upright on the rotated image.
@@ -189,6 +191,7 @@ Partial Friend Module Reports
 
                 R = RB.getReport
             Catch ex As Exception
+                MOD_DrawDeepEX2D.Show_Dimensions = CF
                 R = Nothing
             End Try
             Return R
@@ -253,6 +256,7 @@ Partial Friend Module Reports
                     MyDrawResults(28) = True
 
                     W.DrawHorizontalStackReport(g, I, MOD_3D_Project.Project3D.WaleSections, MyPageHeight, MyPageWidth, 0.0, 0.0, True, MyDrawResults, MyIndex, MOD_3D_Project.Project3D.HydraulicWalers, MOD_3D_Project.Project3D.NODES, MOD_3D_Project.Project3D.NODES_VAR, MOD_3D_Project.Project3D.WallPerimeters, MOD_3D_Project.Project3D)
+                    g.Dispose()
 
                     If useInfoRectInGraphs Then
                         ' The stage shown is the zero-based index into IsActive.
@@ -325,6 +329,7 @@ Partial Friend Module Reports
                         MyDrawResults(28) = True
 
                         W(W_item).DrawHorizontalStackReport(g, I, MOD_3D_Project.Project3D.WaleSections, MyPageHeight, MyPageWidth, 0.0, 0.0, True, MyDrawResults, W_item, MOD_3D_Project.Project3D.HydraulicWalers, MOD_3D_Project.Project3D.NODES, MOD_3D_Project.Project3D.NODES_VAR, MOD_3D_Project.Project3D.WallPerimeters, MOD_3D_Project.Project3D)
+                        g.Dispose()
 
                         If useInfoRectInGraphs Then
                             Dim MT As String = "3D Frame waler " & W(W_item).Name & " results El. " & Math.Round(W(W_item).Z, 3) & MOD_3D_Project.Project3D.GeneralInfo.UnitL & vbCrLf & _
