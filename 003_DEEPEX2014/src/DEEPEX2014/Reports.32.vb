@@ -53,7 +53,7 @@ Partial Module Reports
                 Dim g_height As Integer = 450
                 Dim g_width As Integer = 650
                 Dim b As New Bitmap(Width:=g_width, Height:=g_height, PixelFormat.Format32bppArgb)
-                Dim gr As Graphics = Graphics.FromImage(b)
+                Using gr As Graphics = Graphics.FromImage(b)
 
                 Dim GS As New GraphSetting
 
@@ -85,6 +85,7 @@ Partial Module Reports
 
                 Dim MirrowPlan As Integer = 0
                 SteelConnectionDraw.DrawForReport(c, gr, GS, 0, 0, MirrowPlan, False, Project3D.GeneralInfo, True, Project3D)
+                End Using
                 report.addImage(0, b)
 
                 Dim myTable(,) = c.PrepareWeldTable(Project3D.GeneralInfo)
