@@ -392,6 +392,8 @@ Partial Module Reports
                         MyReport.addSpace(SECTION_TITLE_LEFT)
                         MyReport.addLine(0, "Chart: Damage assessment for load bearing walls, Boscardin-Cording 1989", TABLE_TITLE_FONT)
                         MyReport.addImage(0, bmp)
+                        g.Dispose()
+                        MyGraphContainer.Dispose()
 
                     End If
                     ' A negative index means no hogging result, so this chart is skipped, just as
@@ -436,6 +438,8 @@ Partial Module Reports
                         MyReport.addSpace(SECTION_TITLE_LEFT)
                         MyReport.addLine(0, "Chart: Damage assessment for hogging load bearing walls, Burland 1979 approach", TABLE_TITLE_FONT)
                         MyReport.addImage(0, bmp)
+                        g.Dispose()
+                        MyGraphContainer.Dispose()
 
                     End If
 
