@@ -87,6 +87,9 @@ Partial Module Reports
 
                         bmg.Clear(Color.White)
                         bmg.DrawImage(myImage, 0, 0)
+                        bmg.Dispose()
+                        myImage.Dispose()
+                        GC.Dispose()
 
                         SRB.addImage(0, MyBitmap)
 
@@ -404,6 +407,7 @@ Partial Module Reports
                     Dim Xmin As Double = .SetDrawScale(0, 0, Height, Width, _projInfo)
 
                     .Draw(G, False, True, Xmin, 0, 0, _projInfo, .GRP, 0, False, True)
+                    G.Dispose()
 
                     'Add the image
                     SRB.addImage(0, MyImage)
@@ -513,7 +517,7 @@ Partial Module Reports
                 'Here we can use the reinforcement distro table that can be used in the report display as well
                 'If the concrete detail has any rebars positioned then
                 If Not BD.MyRB Is Nothing Then
-                    If BD.MyRB.Count >= 0 Then
+                    If BD.MyRB.Count > 0 Then
 
                         BD.GenerateRebarTable(True, Tabled, Project3D.GeneralInfo)
 
