@@ -502,7 +502,7 @@ ex1:
         nx = ny0 + 1 + nx2
         nyW = Int((MaxLevel - (Top_wall - Hw)) / (dy + 1))
         DyL = (MaxLevel - (Top_wall - Hw)) / nyW
-        ny = Int(Top_wall - Hw - GRF.Ymin) / (dy + 1)
+        ny = Int((Top_wall - Hw - GRF.Ymin) / (dy + 1))
         ty = (Top_wall - Hw - GRF.Ymin) / ny
         ny = nyW + 1 + ny
 
