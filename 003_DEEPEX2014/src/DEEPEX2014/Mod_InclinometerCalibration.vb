@@ -437,9 +437,9 @@ Module MOD_InclinometerCalibration
                         End If
                     Catch ex As Exception
                         fitness(p) = Double.MaxValue
-                        ' Only exceptions that escape EvaluateMultiStageFitness are counted. An
-                        ' analysis error caught inside it scores Double.MaxValue without adding to
-                        ' failureCount.
+                        ' Exceptions from the evaluation arrive here. The analysis function
+                        ' catches its own errors, and its Nothing result scores Double.MaxValue
+                        ' without adding to failureCount.
                         failureCount += 1
                         Console.WriteLine("  Individual " & p & " evaluation failed: " & ex.Message)
                     End Try
@@ -868,7 +868,7 @@ Module MOD_InclinometerCalibration
 
             Catch ex As Exception
                 Console.WriteLine("Multi-stage fitness evaluation failed: " & ex.Message)
-                Return Double.MaxValue
+                Throw
             End Try
         End Function
 
