@@ -292,7 +292,7 @@ skipC:
                         GR1.Ytitle = "dx (in)"
                         GR1.MajorGridY = 1
                         GR1.MinorGridY = 0.25
-                        If xH > 10 Then GR1.MajorGridX = 5 : GR1.MinorGridX = 1
+                        If xH > 10 Then GR1.MajorGridY = 5 : GR1.MinorGridY = 1
                     Case >= 2
                         GR1.Ytitle = "dx (" & MyI.UnitD & ")"
                         GR1.MajorGridX = 2
