@@ -135,6 +135,7 @@ Partial Module MOD_RCsolver_Calculations
                 V_RebarIsGood = False
                 MyXML.Add_SimpleEqual("Provided strength steel " + GREEK_PHI + "V", "s", Math.Round(PhiVs, 3), "kN exceeds maximum permitted.")
                 MyXML.Add_SimpleText("Shear capacity strength set to zero.")
+                Vn = 0.0#
 
                 OUTtext = OUTtext + "Shear reinf greater than upper limit" & vbNewLine
             Else
@@ -205,7 +206,7 @@ Partial Module MOD_RCsolver_Calculations
                     If Sv > Smax Then
                         V_RebarIsGood = False
                         MeetsSmax = False
-                        Vn = PhiVs + TC_KN
+                        Vn = 0.0#
                         OUTtext = OUTtext + "Shear reinf. spacing greater than d/2." & vbNewLine
                         MyXML.Add_SimpleText("Shear spacing is greater than 0.75d or 30 cm, does not meet IS456 requirements.")
                         MyXML.Add_SimpleText("Shear capacity strength set to zero.")
@@ -216,7 +217,8 @@ Partial Module MOD_RCsolver_Calculations
                         If Av < As_MIN Then
                             V_RebarIsGood = False
                             MyXML.Add_SimpleText("Shear reinforcement does not meet minimum area requirements. Capacity set to zero.")
-                            OUTtext = "Shear reinf. does not meet min. area requirements" & vbNewLine
+                            OUTtext = OUTtext + "Shear reinf. does not meet min. area requirements" & vbNewLine
+                            Vn = 0.0#
                             V_RebarIsGood = False
                         Else
                             V_RebarIsGood = True
@@ -234,7 +236,7 @@ SetResult:
                 ' Divides by the entry factors to return force and spacing in the caller's units.
                 Vn = Vn * (1.0# / MyUnitConversion.F)
                 Smax1 = Smax1 * (1.0# / MyUnitConversion.Dx)
-                MyXML.Add_SimpleEqual("Max. shear reinforcement spacing S", "max", Math.Round(Smax, MyI.RoundDX), MyI.UnitD)
+                MyXML.Add_SimpleEqual("Max. shear reinforcement spacing S", "max", Math.Round(Smax1, MyI.RoundDX), MyI.UnitD)
                 MyXML.Add_SimpleEqual(GREEK_PHI + "V", "n", Math.Round(Vn, 3), MyI.UnitF)
             End If
 
@@ -257,7 +259,7 @@ SetResult:
                 Angle = Math.Atan(0.5 * S / d)
                 MyXML.Add_TwoParameterFraction("Spiral reinfocement step v", "", "0.5 S", "v", "d", "", Math.Round(0.5 * S / d, 3), " ")
                 MyXML.Add_SimpleEqual(GREEK_THETA, "", "atan(v)", Math.Round(Angle * 180.0# / Math.PI, 3) & " degrees")
-                Vs = (Av * Fy * (Math.Sin(Angle) + Math.Cos(Angle))) * d / S
+                Vs = (Av * Fy * (Math.Sin(Angle) + Math.Cos(Angle))) * d / S * MyI.ConvFY
                 MyXML.Add_FractionTwoByOne("V", "s", "d A", "v.st", "", "F", "yv", "", "S", "v", "", Math.Round(Vs, MyI.RoundF), MyI.UnitF + " (spiral reinforcement 40.4.c)")
             End If
             Return Vs
@@ -322,7 +324,7 @@ SetResult:
                 Dim xxx(5) As Double
                 Dim yyy(5) As Double
                 xxx = {150.0#, 175.0#, 200.0#, 225.0#, 250.0#, 275.0#, 300.0#}
-                yyy = {1.3, 1.25, 1.2, 1.1, 1.05, 1.0#}
+                yyy = {1.3, 1.25, 1.2, 1.15, 1.1, 1.05, 1.0#}
                 Dim Kc As Double
                 Find_VALatX(xxx, yyy, SlabThickmm, Kc, 0)
                 Return Kc
