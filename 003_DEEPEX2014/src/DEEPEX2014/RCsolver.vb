@@ -21,8 +21,8 @@ Partial Module MOD_RCsolver_Calculations
 
         ''' <summary>
         ''' Checks shear in a circular column under AREMA 2015. Returns the design shear capacity in
-        ''' the caller's units and reports each step to MyXML. Callers must also read V_RebarIsGood
-        ''' and MeetsSmax, because some failing paths still return a nonzero capacity.
+        ''' the caller's units and reports each step to MyXML. Every failing path returns zero
+        ''' capacity; V_RebarIsGood and MeetsSmax tell which check failed.
         ''' </summary>
         Public Function AREMA_2015_Vu_CIRCOL(ByRef SL As ConcreteSection, ByVal Mu As Double, ByVal Vu As Double, ByRef IsSpiral As Boolean, ByRef V_RebarIsGood As Boolean, ByRef OUTtext As String, ByVal MyU As Integer, ByRef Smax1 As Double, ByRef MeetsSmax As Boolean, ByRef CC As ConcreteCode, ByVal Nu As Double, ByRef OptionIncludeAxial As Boolean, ByRef MyXML As MyXML_Result, ByRef MyI As ProjectInformation) As Double
 
@@ -59,7 +59,7 @@ Partial Module MOD_RCsolver_Calculations
 #Region "Area limit"
             ' The gross area is capped at the full circle. For example, H = 36 gives PI * 36^2 / 4
             ' = 1017.9.
-            Alim = Min(Alim, PI * SL.H ^ 2 / 4)
+            Alim = Min(Alim, PI * C1.H ^ 2 / 4)
 #End Region
 
             phiv = CC.Fv : phi = CC.Fv : fy = C1.Fy
@@ -149,7 +149,7 @@ Partial Module MOD_RCsolver_Calculations
                         ' AREMA_AvMin receives below.
                         Dv = C1.H - 2 * C1.RStop(0).C
                         ' Avtot / 2 is the area of one bar.
-                        Dtie = Dv - Sqrt(Avtot / 2) * 4 / PI
+                        Dtie = Dv - Sqrt(4 * (Avtot / 2) / PI)
                         Kr = SpiralVolumetricRatio(Dtie, Dv, Avtot * 0.5, Sv)
 
                         ' The 3 in spacing limit and the minimum spiral ratio apply only when the
@@ -196,7 +196,7 @@ Partial Module MOD_RCsolver_Calculations
 
                     If IsSpiral Then
                         Dv = C1.H - 2 * C1.RStop(0).C
-                        Dtie = Dv - Sqrt(Avtot / 2) * 4 / PI
+                        Dtie = Dv - Sqrt(4 * (Avtot / 2) / PI)
                         Kr = SpiralVolumetricRatio(Dtie, Dv, Avtot * 0.5, Sv)
 
                         If CC.Index = Code_AREMA_2015 Then
@@ -240,7 +240,8 @@ Partial Module MOD_RCsolver_Calculations
                 If Avtot < Av_min Then
                     V_RebarIsGood = False
                     MyXML.Add_SimpleText("Shear reinforcement does not meet minimum area requirements. Capacity set to zero.")
-                    OUTtext = "Shear reinf. does not meet min. area requirements" & vbNewLine
+                    OUTtext = OUTtext & "Shear reinf. does not meet min. area requirements" & vbNewLine
+                    Vu2 = 0.0
                     V_RebarIsGood = False
                 Else
                     V_RebarIsGood = True
@@ -270,7 +271,7 @@ L0:
                 Vu2 *= 1 / U1.F
                 Smax1 = Smax1 * (1 / U1.Dx)
 
-                MyXML.Add_SimpleEqual("Max. shear reinforcement spacing S", "max", CStr(Round(Smax, MyI.RoundDX)), MyI.UnitD)
+                MyXML.Add_SimpleEqual("Max. shear reinforcement spacing S", "max", CStr(Round(Smax1, MyI.RoundDX)), MyI.UnitD)
 
                 MyXML.Add_SimpleEqual(Mod_Math.GREEK_PHI & "V", "n", CStr(Round(Vu2, 3)), MyI.UnitF)
 
