@@ -54,7 +54,7 @@ Partial Module MOD_RCsolver_Calculations
                 AVtot *= C.A
                 Ag *= C.A
             End If
-            Ag = Min(Ag, PI * SL.H ^ 2 / 4)
+            Ag = Min(Ag, PI * SLred.H ^ 2 / 4)
             Phi_c = CC.Fv
             Phi_v = CC.Fv
             Fyt = SLred.Fy
@@ -115,7 +115,7 @@ Partial Module MOD_RCsolver_Calculations
                             ' IsSpiral is set, this value rather than the floored one reaches
                             ' AREMA_AvMin below.
                             D = SLred.H - 2 * SLred.RStop(0).C
-                            Dim Dc As Double = D - Sqrt(AVtot / 2) * 4 / PI
+                            Dim Dc As Double = D - Sqrt(4 * (AVtot / 2) / PI)
                             Dim Ac As Double = AVtot * 0.5
                             Dim pspiral As Double = SpiralVolumetricRatio(Dc, D, Ac, Av_a)
                             ' Only the code whose index is Code_AREMA_2015 adds the 3-inch pitch
@@ -152,7 +152,7 @@ Partial Module MOD_RCsolver_Calculations
                         MyXML.Add_TwoParameterMinComma("Max shear bar spacing S", "max", "0.25 d", "", "12 inch", "", Round(Smax, 3), "inch")
                         If IsSpiral Then
                             D = SLred.H - 2 * SLred.RStop(0).C
-                            Dim Dc As Double = D - Sqrt(AVtot / 2) * 4 / PI
+                            Dim Dc As Double = D - Sqrt(4 * (AVtot / 2) / PI)
                             Dim Ac As Double = AVtot * 0.5
                             Dim pspiral As Double = SpiralVolumetricRatio(Dc, D, Ac, Av_a)
                             If CC.Index = Code_AREMA_2015 Then
@@ -183,7 +183,8 @@ Partial Module MOD_RCsolver_Calculations
                     If AVtot < AvMin Then
                         V_RebarIsGood = False
                         MyXML.Add_SimpleText("Shear reinforcement does not meet minimum area requirements. Capacity set to zero.")
-                        OUTtext = "Shear reinf. does not meet min. area requirements" & vbCrLf
+                        OUTtext &= "Shear reinf. does not meet min. area requirements" & vbCrLf
+                        Vn = 0
                         V_RebarIsGood = False
                     Else
                         V_RebarIsGood = True
@@ -207,7 +208,7 @@ Partial Module MOD_RCsolver_Calculations
             If Not MyU < 2 Then
                 Vn = Vn * (1 / C.F) 'Convert to kips
                 Smax1 = Smax1 * (1 / C.Dx)
-                MyXML.Add_SimpleEqual("Max. shear reinforcement spacing S", "max", Round(Smax, MyI.RoundDX), MyI.UnitD)
+                MyXML.Add_SimpleEqual("Max. shear reinforcement spacing S", "max", Round(Smax1, MyI.RoundDX), MyI.UnitD)
                 MyXML.Add_SimpleEqual(GREEK_PHI & "V", "n", Round(Vn, 3), MyI.UnitF)
             End If
             AREMA_2021_Vu_CIRCOL = Vn
