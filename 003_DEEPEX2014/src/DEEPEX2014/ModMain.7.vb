@@ -107,7 +107,7 @@ Partial Module ModMain
             End If
         End If
         If (MySoil.SoilType = 1) Then
-            Select Case DS.Staging(0).S(0).UndrainedAnalysis
+            Select Case DS.Staging(0).S(MyN).UndrainedAnalysis
                 Case 0
                     Coh_Code = C_Code
                 Case 1
@@ -136,7 +136,7 @@ Partial Module ModMain
         End If
         ' In mode 3 the friction angle was taken from FRu, so it is reduced with the Su factor
         ' instead of the friction factor.
-        If (MySoil.SoilType = 1 And DS.Staging(0).S(0).UndrainedAnalysis = 3) Then Fr_Code = Su_Code
+        If (MySoil.SoilType = 1 And DS.Staging(0).S(MyN).UndrainedAnalysis = 3) Then Fr_Code = Su_Code
         ReturnVal.FR = Math.Atan(Math.Tan(ReturnVal.FR * Math.PI / 180) / Fr_Code) * 180 / Math.PI
         ' Cohesion is divided by the factor picked for the undrained mode. For example, c = 50
         ' with a factor of 1.4 gives 35.7.
@@ -169,7 +169,7 @@ Partial Module ModMain
 
 
             If (MySoil.SoilType = 1) Then
-                Select Case DS.Staging(0).S(0).UndrainedAnalysis
+                Select Case DS.Staging(0).S(MyN).UndrainedAnalysis
                     Case 0
                         Coh_Code = C_Code
                     Case 1
@@ -192,7 +192,7 @@ Partial Module ModMain
                 ReturnVal.FRcv = Math.Atan(Math.Tan(ReturnVal.FR * Math.PI / 180) / Fr_Code) * 180 / Math.PI
                 ReturnVal.FRpeak = Math.Atan(Math.Tan(ReturnVal.FR * Math.PI / 180) / Fr_Code) * 180 / Math.PI
             End If
-            If (MySoil.SoilType = 1 And DS.Staging(0).S(0).UndrainedAnalysis = 3) Then Fr_Code = Su_Code
+            If (MySoil.SoilType = 1 And DS.Staging(0).S(MyN).UndrainedAnalysis = 3) Then Fr_Code = Su_Code
             ReturnVal.FR = Math.Atan(Math.Tan(ReturnVal.FR * Math.PI / 180) / Fr_Code) * 180 / Math.PI
             ReturnVal.c = ReturnVal.c / Coh_Code
         End If
