@@ -223,7 +223,7 @@ Partial Module MOD_DeepCalculator
                     ' The earthquake wedge reaches 0.66 of the back line height past its top,
                     ' toward DR_SIDE. Example: a height of 9 gives 5.94.
                     Dim Rout As Double = BackLine.xp(0) + DR_SIDE * 0.66 * Math.Abs(BackLine.yp(0) - BackLine.yp(BackLine.np))
-                    Dim Delta_R As Double = 2 * Rout / (BackLine.np)
+                    Dim Delta_R As Double = 2 * Math.Abs(Rout - BackLine.xp(0)) / (BackLine.np)
                     Dim MiSur As Double = AverageSurfaceAngle_X1X2(MyN, BackLine.xp(0), Rout, ST, DS.Staging(Windex).MyWall, P3, Delta_R)
                     ' The averaged surface angle is signed by the side being checked.
                     MiSur = MiSur * DR_SIDE
