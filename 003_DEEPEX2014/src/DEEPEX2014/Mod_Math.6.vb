@@ -399,14 +399,14 @@ Partial Module Mod_Math
             Dim LowerY As Object = -Math.Sqrt((R ^ 2) - (X1 - XC) ^ 2) + YC
 
             If Y1 = OverY Then
-                Aradian = FindAnglefromX(X1, Y1, XC, 0)
+                Aradian = FindAnglefromX(X1, Y1, XC, YC)
                 Aradian = Aradian - PI / 2
                 m = Math.Tan(Aradian)
                 TangentOfPointToCircle = True
                 Exit Function
             End If
             If Y1 = LowerY Then
-                Aradian = FindAnglefromX(X1, Y1, XC, 0)
+                Aradian = FindAnglefromX(X1, Y1, XC, YC)
                 Aradian = Aradian - PI / 2
                 m = Math.Tan(Aradian)
                 TangentOfPointToCircle = True
