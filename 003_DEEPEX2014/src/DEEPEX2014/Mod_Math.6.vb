@@ -148,7 +148,7 @@ Partial Module Mod_Math
             Angle = Angle + GetAngle(points(i).X, points(i).Y, X, Y, points(i + 1).X, points(i + 1).Y)
         Next
 
-        Return Abs(Angle) > 0.000001
+        Return Abs(Angle) > 0.001
     End Function
     Public Function PointInPolygon(ByRef points As List(Of sNodeCl), X As Double, Y As Double) As Boolean
 
@@ -159,7 +159,7 @@ Partial Module Mod_Math
             Angle = Angle + GetAngle(points(i).x, points(i).y, X, Y, points(i + 1).x, points(i + 1).y)
         Next
 
-        Return Abs(Angle) > 0.000001
+        Return Abs(Angle) > 0.001
     End Function
     Public Function PointInPolygon(ByRef points As List(Of MOD_NodeClass.NODE), X As Double, Y As Double) As Boolean
 
@@ -170,7 +170,7 @@ Partial Module Mod_Math
             Angle = Angle + GetAngle(points(i).X, points(i).Y, X, Y, points(i + 1).X, points(i + 1).Y)
         Next
 
-        Return Abs(Angle) > 0.000001
+        Return Abs(Angle) > 0.001
     End Function
     Public Function PointInPolygon(ByRef points As List(Of MOD_RC_Slab.Node3D), X As Double, Y As Double) As Boolean
 
@@ -181,7 +181,7 @@ Partial Module Mod_Math
             Angle = Angle + GetAngle(points(i).X, points(i).Y, X, Y, points(i + 1).X, points(i + 1).Y)
         Next
 
-        Return Abs(Angle) > 0.000001
+        Return Abs(Angle) > 0.001
     End Function
     ''' <summary>
     ''' PTX and PTY are indexed together, so PTY needs at least as many entries as PTX.
@@ -195,7 +195,7 @@ Partial Module Mod_Math
             Angle = Angle + GetAngle(PTX(i), PTY(i), X, Y, PTX(i + 1), PTY(i + 1))
         Next
 
-        Return Abs(Angle) > 0.000001
+        Return Abs(Angle) > 0.001
     End Function
 
     Public Function PointInPolygon(ByRef PTX As List(Of Double), ByRef PTY As List(Of Double), X As Double, Y As Double) As Boolean
@@ -207,7 +207,7 @@ Partial Module Mod_Math
             Angle = Angle + GetAngle(PTX(i), PTY(i), X, Y, PTX(i + 1), PTY(i + 1))
         Next
 
-        Return Abs(Angle) > 0.000001
+        Return Abs(Angle) > 0.001
     End Function
 
 
