@@ -750,7 +750,7 @@ Partial Module Mod_Math
 
         N1.X = N1.X + OFX * Math.Cos(AlphaXYRAD)
         N1.Y = N1.Y + OFX * Math.Sin(AlphaXYRAD)
-        N1.Z = N1.Z + OFX * Math.Sin(AzRAD)
+        N1.Z = N1.Z + OFFset * Math.Sin(AzRAD)
     End Sub
     ''' <summary>
     ''' The angles here are in degrees.
@@ -762,7 +762,7 @@ Partial Module Mod_Math
 
         N1.X = N1.X + OFX * Math.Cos(AlphaXY * Math.PI / 180)
         N1.Y = N1.Y + OFX * Math.Sin(AlphaXY * Math.PI / 180)
-        N1.Z = N1.Z + OFX * Math.Sin(Az * Math.PI / 180)
+        N1.Z = N1.Z + OFFset * Math.Sin(Az * Math.PI / 180)
     End Sub
     Function OffSetNode(ByRef x As Double, ByRef y As Double, ByRef z As Double, ByRef OFFset As Double, ByRef AlphaXY As Double, ByRef Az As Double) As MOD_RC_Slab.Node3D
         Dim OFX As Double
@@ -771,7 +771,7 @@ Partial Module Mod_Math
         Dim n1 As New MOD_RC_Slab.Node3D()
         n1.X = x + OFX * Math.Cos(AlphaXY * Math.PI / 180)
         n1.Y = y + OFX * Math.Sin(AlphaXY * Math.PI / 180)
-        n1.Z = z + OFX * Math.Sin(Az * Math.PI / 180)
+        n1.Z = z + OFFset * Math.Sin(Az * Math.PI / 180)
         Return n1
     End Function
     Function OffSetNodeObj(ByRef N1 As MOD_NodeClass.NODE, ByRef OFFset As Double, ByRef AlphaXY As Double, ByRef Az As Double) As MOD_NodeClass.NODE
@@ -782,7 +782,7 @@ Partial Module Mod_Math
         OffSetNodeObj = New MOD_NodeClass.NODE(False)
         OffSetNodeObj.X = N1.X + OFX * Math.Cos(AlphaXY)
         OffSetNodeObj.Y = N1.Y + OFX * Math.Sin(AlphaXY)
-        OffSetNodeObj.Z = N1.Z + OFX * Math.Sin(Az)
+        OffSetNodeObj.Z = N1.Z + OFFset * Math.Sin(Az)
     End Function
 
     Function OffSetNode3D(ByRef N1 As MOD_RC_Slab.Node3D, ByRef OFFset As Double, ByRef AlphaXY As Double, ByRef Az As Double) As MOD_RC_Slab.Node3D
@@ -793,7 +793,7 @@ Partial Module Mod_Math
         Dim NewNode As New MOD_RC_Slab.Node3D()
         NewNode.X = N1.X + OFX * Math.Cos(AlphaXY * Math.PI / 180)
         NewNode.Y = N1.Y + OFX * Math.Sin(AlphaXY * Math.PI / 180)
-        NewNode.Z = N1.Z + OFX * Math.Sin(Az * Math.PI / 180)
+        NewNode.Z = N1.Z + OFFset * Math.Sin(Az * Math.PI / 180)
         Return NewNode
     End Function
     ''' <summary>
@@ -807,7 +807,7 @@ Partial Module Mod_Math
         Dim NewNode As New MOD_RC_Slab.Node3D()
         NewNode.X = N1.X + OFX * Math.Cos(AlphaXYrad)
         NewNode.Y = N1.Y + OFX * Math.Sin(AlphaXYrad)
-        NewNode.Z = N1.Z + OFX * Math.Sin(Az * Math.PI / 180)
+        NewNode.Z = N1.Z + OFFset * Math.Sin(Az * Math.PI / 180)
         Return NewNode
     End Function
     ''' <summary>
