@@ -389,7 +389,7 @@ Module OpenSeesOperator
                 ' unchanged.
                 stress.PYpileRES(I).DX = CDbl(linee(0)) * Cos(angle * 2 * PI / 360.0) + CDbl(linee(2)) * Sin(angle * 2 * PI / 360)
                 stress.PYpileRES(I).DY = CDbl(linee(1))
-                stress.PYpileRES(I).DZ = CDbl(linee(2)) * Cos(angle * 2 * PI / 360.0) + CDbl(linee(0)) * Sin(angle * 2 * PI / 360)
+                stress.PYpileRES(I).DZ = CDbl(linee(2)) * Cos(angle * 2 * PI / 360.0) - CDbl(linee(0)) * Sin(angle * 2 * PI / 360)
                 stress.PYpileRES(I).RX = CDbl(linee(3))
                 stress.PYpileRES(I).RY = CDbl(linee(4))
                 stress.PYpileRES(I).RZ = CDbl(linee(5))
