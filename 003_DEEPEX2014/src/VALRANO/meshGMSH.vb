@@ -601,7 +601,7 @@ Public Class meshGMSH
 
         ElseIf Math.Abs(D) <= epsilon And Math.Abs(sNum) <= epsilon Then 'If they are collinear.
 
-            If (0 <= dotProduct(w, s) And dotProduct(w, s) <= dotProduct(s, s) Or 0 <= dotProduct(w, v) And dotProduct(w, v) <= dotProduct(v, v)) Then
+            If (0 <= dotProduct(w, s) And dotProduct(w, s) <= dotProduct(s, s) Or 0 <= -dotProduct(w, v) And -dotProduct(w, v) <= dotProduct(v, v)) Then
                 Return {1} 'Collinear lines.
             Else
                 Return {0} 'Lines are collinear, and do not intersect.
