@@ -651,7 +651,7 @@ Namespace DEEPEX2014
             If Math.Abs(D) <= SMALL_NUM And Math.Abs(sI) <= SMALL_NUM Then
                 ' Collinear pairs return 1 only when the dot-product tests find overlap. Separate
                 ' pieces of the same line return 0.
-                If 0 <= dotProduct(w, u) And dotProduct(w, u) <= dotProduct(u, u) Or 0 <= dotProduct(w, v) And dotProduct(w, v) <= dotProduct(v, v) Then
+                If 0 <= dotProduct(w, u) And dotProduct(w, u) <= dotProduct(u, u) Or 0 <= -dotProduct(w, v) And -dotProduct(w, v) <= dotProduct(v, v) Then
                     Return {1} 'collinearity only
                 Else
                     Return {0}
