@@ -162,8 +162,12 @@ Namespace DEEPEX2014
             For j = 0 To x.Count - 2
                 Dim test = SegmentsIntersecting(New MeshSegment(New MeshNode(0, x(j), y(j), 0), New MeshNode(0, x(j + 1), y(j + 1), 0)), New MeshSegment(New MeshNode(0, xmmm, ymmm, 0), New MeshNode(0, xo, yo, 0)))
                 ' Codes 1 and 2 are contact with the boundary, which counts as inside at once.
-                If test(0) = 1 Or test(0) = 2 Then
-                    Return True
+                If test(0) = 1 Then
+                    If xo >= Math.Min(x(j), x(j + 1)) And xo <= Math.Max(x(j), x(j + 1)) And yo >= Math.Min(y(j), y(j + 1)) And yo <= Math.Max(y(j), y(j + 1)) Then Return True
+                ElseIf test(0) = 2 Then
+                    If test.Length = 1 OrElse test(1) = 1 Then Return True
+                    Dim k As Integer = If(test(2) = 1, j + 1, j)
+                    If (xo - xmmm) * (y(k) - ymmm) - (yo - ymmm) * (x(k) - xmmm) > 0 Then num += 1
                 ElseIf test(0) = 3 Then
                     num += 1
                 End If
