@@ -197,7 +197,13 @@ Namespace DEEPEX2014
 
                 ' A collinear overlap (1) or any endpoint contact (2) returns True at once, so
                 ' points on the boundary count as inside.
-                If val(0) = 1 Or val(0) = 2 Then Return True
+                If val(0) = 1 Then
+                    If xo >= Math.Min(Me.x(i), Me.x(i + 1)) And xo <= Math.Max(Me.x(i), Me.x(i + 1)) And yo >= Math.Min(Me.y(i), Me.y(i + 1)) And yo <= Math.Max(Me.y(i), Me.y(i + 1)) Then Return True
+                ElseIf val(0) = 2 Then
+                    If val.Length = 1 OrElse val(1) = 1 Then Return True
+                    Dim k As Integer = If(val(2) = 1, i + 1, i)
+                    If (xo - xmaxN) * (Me.y(k) - ymaxN) - (yo - ymaxN) * (Me.x(k) - xmaxN) > 0 Then intersections = intersections + 1
+                End If
 
                 If val(0) = 3 Then intersections = intersections + 1
 
