@@ -323,8 +323,8 @@ Partial Module Reports
 
                     SRB.addLines(0, "Torque rating method parameters for helical anchor.", SECTION_TEXT_FONT)
                     SRB.addLines(0, "Torque rating (by Manufacturer) Tel= " & Math.Round(H.Ty, 3) & " " & Project3D.GeneralInfo.UnitM, SECTION_TEXT_FONT)
-                    ' kT is printed as a factor per force unit.
-                    SRB.addLines(0, "Torque installation factor kT = " & Math.Round(H.kT, 3) & "/" & Project3D.GeneralInfo.UnitF, SECTION_TEXT_FONT)
+                    ' kT is printed as a factor per length unit.
+                    SRB.addLines(0, "Torque installation factor kT = " & Math.Round(H.kT, 3) & "/" & Project3D.GeneralInfo.UnitL, SECTION_TEXT_FONT)
 
                 Next
 
