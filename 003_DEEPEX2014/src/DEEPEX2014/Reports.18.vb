@@ -269,6 +269,7 @@ Partial Module Reports
 
 
                         G1.Dispose()
+                        FRM.Dispose()
                         R.addSpace(SECTION_TITLE_LEFT)
 
                     End If
@@ -359,6 +360,7 @@ Partial Module Reports
                     R.addSpace(SECTION_TITLE_LEFT)
 
                 Next
+                FRM.Dispose()
 
                 Return R.getReport
             Catch ex As Exception
