@@ -636,6 +636,7 @@ Partial Module Reports
                 MyFilters(13) = True
 
                 Frame3D_InsertPlan(MyN, G1, DeltaX, DeltaY, MyCurrentLevel, MyFilters, False, Project3D_Deep.Show_3D_StructuralSections, Project3D)
+                G1.Dispose()
 
                 img.RotateFlip(RotateFlipType.Rotate270FlipNone)
 
