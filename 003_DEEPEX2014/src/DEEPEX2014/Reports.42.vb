@@ -598,7 +598,7 @@ Partial Module Reports
                             ' display in minutes. For example, 754 gives 12.6 min.
                             rb.addText(0, "Total travel time: " & Math.Round(res.TotalTravelTime / 60, 1) & " min for line " & res.Name, SECTION_TEXT_FONT)
 
-                            Dim aBmp As New System.Drawing.Bitmap(620, 325)
+                            Dim aBmp As New System.Drawing.Bitmap(620, 385)
 
                             Dim label As String = "Line " & res.Name
 
@@ -643,7 +643,7 @@ Partial Module Reports
 
                             ' The position-versus-time graph goes through the same size, paint,
                             ' capture and edge-masking steps as the speed graph above.
-                            Dim aBmp2 As New System.Drawing.Bitmap(620, 325)
+                            Dim aBmp2 As New System.Drawing.Bitmap(620, 385)
 
                             label = "Line " & res.Name
 
