@@ -122,6 +122,7 @@ Partial Module MOD_RCsolver_Calculations
                 V_RebarIsGood = False
                 MyXML.Add_SimpleEqual("Provided strength steel " & GREEK_PHI & "V", "s", CStr(Round(Vs, 3)), "kN exceeds maximum permitted.")
                 MyXML.Add_SimpleText("Shear capacity strength set to zero.")
+                Vn = 0
                 OUTtext &= "Shear reinf greater than upper limit" & vbCrLf
             Else
                 If Abs(Vu) > Vc Then
@@ -163,12 +164,11 @@ Partial Module MOD_RCsolver_Calculations
                         If S > Smax Then
                             V_RebarIsGood = False
                             MeetsSmax = False
-                            Vn = Vs + Vc
+                            Vn = 0
                             OUTtext &= "Shear reinf. spacing greater than max. requirements" & vbCrLf
                             MyXML.Add_SimpleText("Shear spacing is greater than 0.75d or 30 cm, does not meet IS456 requirements.")
                             MyXML.Add_SimpleText("Shear capacity strength set to zero.")
-                            ' The jump skips the minimum-area check below and leaves Vn at Vs +
-                            ' Vc.
+                            ' The jump skips the minimum-area check below.
                             GoTo OutStep
                         End If
                     Else
@@ -176,7 +176,7 @@ Partial Module MOD_RCsolver_Calculations
                             If S > Smax Then
                                 V_RebarIsGood = False
                                 MeetsSmax = False
-                                Vn = Vs + Vc
+                                Vn = 0
                                 OUTtext &= "Shear reinf. spacing greater than max requirements." & vbCrLf
                                 MyXML.Add_SimpleText("Shear spacing is greater than 0.75d or 30 cm, does not meet IS456 requirements.")
                                 MyXML.Add_SimpleText("Shear capacity strength set to zero.")
@@ -201,6 +201,7 @@ Partial Module MOD_RCsolver_Calculations
                         V_RebarIsGood = False
                         MyXML.Add_SimpleText("Shear reinforcement does not meet minimum area requirements. Capacity set to zero.")
                         OUTtext &= "Shear reinf. does not meet min. area requirements" & vbCrLf
+                        Vn = 0
                         V_RebarIsGood = False
                     Else
                         V_RebarIsGood = True
