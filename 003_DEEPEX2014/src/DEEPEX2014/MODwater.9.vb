@@ -156,7 +156,6 @@ Partial Module MODwater
         Dim WSL, ZSL, VAF, ZSR, XL, XR As Double
         Dim YourWallThick As Double
         Dim yw1, yw2 As Double
-        Dim looseDone As Boolean = False
 
         WSL = GWT.Z 'third
         ZSL = GWT.Zexc
@@ -217,7 +216,6 @@ SearchX2:
         End If
 
 
-SearchZ1:
         For k1 As Integer = 0 To k
             ' n is the grid row at the active wall bottom, yw1 - VAF. If several rows match to 2
             ' decimals, the last one wins.
@@ -228,14 +226,13 @@ SearchZ1:
 
         ' If no row matches even within 0.25, n stays 0, the grid bands are skipped and only the
         ' standing-water and lining passes apply.
-        If n = 0 And Not looseDone Then
+        If n = 0 Then
             For k1 As Integer = 0 To k
                 If Pw(x1, k1).Y >= yw1 - VAF - 0.25 And Pw(x1, k1).Y <= yw1 - VAF + 0.25 Then
+                    ' The first row within 0.25 is kept. The exact search above matched no row
+                    ' past row 0, so running it again could not change n.
                     n = k1
-                    looseDone = True
-                    ' After the loose match the exact search runs again. It only overwrites n on
-                    ' an exact match, so otherwise the loose row is kept.
-                    GoTo SearchZ1
+                    Exit For
                 End If
             Next
         End If
