@@ -42,6 +42,7 @@ Partial Module MODwater
                     End If
                 Next
             Next
+            If c < 0 Then Return U_Point
             For j = 0 To c
                 ' A point lying exactly on a node takes that node's pressure without
                 ' interpolation.
@@ -70,7 +71,6 @@ Partial Module MODwater
                 If d(j) < LL(3) And j <> Nc(0) And j <> Nc(1) And j <> Nc(2) Then Nc(3) = j : LL(3) = d(j)
             Next
             Dim f1 As Double, f2 As Double
-            If c < 0 Then Return U_Point
             ' First rule: the point lies on the segment between two of the four nodes.
             ' Collinearity is tested with slopes rounded to one decimal, and the value is
             ' interpolated along x.
