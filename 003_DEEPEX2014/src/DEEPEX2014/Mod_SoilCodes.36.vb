@@ -452,12 +452,10 @@ Partial Module MOD_SoilCodes
 
                 SetAASHTO_TransientLoads(s, 0.0, 0.0)
                 s.FS_EQ.SetValues(0.7, 0.0)
-                ' F_EQ is copied here from the 0.7 just set. FS_EQ is set again further down to the
-                ' same 0.7, so F_EQ and FS_EQ both end at 0.7.
+                ' F_EQ is copied here from the 0.7 just set, so F_EQ and FS_EQ both end at 0.7.
                 s.F_EQ = s.FS_EQ.ValMax
                 s.FS_DeadLoad.SetValues(0.6, 0.6)
                 s.FS_EV.SetValues(0.6, 0.6)
-                s.FS_EQ.SetValues(0.7, 0.0)
                 s.FS_SNOW.SetValues(0.0, 0)
                 s.FS_WL.SetValues(0.0, 0)
                 s.FS_WS.SetValues(0.0, 0)
