@@ -257,6 +257,9 @@ Partial Module MOD_DeepCalculator
                 'and unit stress applied.
                 qt = 2 * F1 / Zeff * ImpactF
                 qtbot = qt / Zeff
+                ' The top of the triangle, where the pressure is zero, is the lower of the wall top
+                ' and the ground point next to the wall: the last one on the left side, the first
+                ' one on the right.
                 If DR_SIDE = -1 Then ELss = Math.Min(ST.WallTopActive, ST.SurfaceL(ST.SurfaceL.GetUpperBound(0)).Y)
                 If DR_SIDE = 1 Then ELss = Math.Min(ST.WallTopActive, ST.SurfaceR(0).Y)
                 tempECHO = tempECHO & vbNewLine & MySpaceS & "* Embedment depth For upper wall      D1= " & Math.Round(D1, 3) & MyI.UnitL & vbNewLine
@@ -271,9 +274,6 @@ Partial Module MOD_DeepCalculator
                 End If
 
                 If DR_SIDE = -1 Then
-                    ' The top of the triangle is the lower of the wall top and the last ground
-                    ' point on the left side, so the pressure is zero there.
-                    ELss = Math.Min(ST.WallTopActive, ST.SurfaceL(ST.SurfaceL.GetUpperBound(0)).Y)
                     I2b = Find_iAtEL(W2, ST.WallBottomActive)
                     I2a = Find_iAtEL(W2, ELss)
                     ' Walks down W2 from the impact surface. The walk ends once the nodes drop to
@@ -314,8 +314,7 @@ Partial Module MOD_DeepCalculator
                         End If
                     Next i
                 ElseIf DR_SIDE = 1 Then
-                    ' Same as the left side, using the first ground point on the right.
-                    ELss = Math.Min(ST.WallTopActive, ST.SurfaceR(0).Y)
+                    ' Same as the left side, on the right-side springs.
                     I2b = Find_iAtEL(W2, ST.WallBottomActive)
                     I2a = Find_iAtEL(W2, ELss)
                     For i = I2a To I2b
