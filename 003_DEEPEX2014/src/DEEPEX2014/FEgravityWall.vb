@@ -195,8 +195,9 @@ Namespace DEEPEX2014
 
                 Dim val = SegmentsIntersecting(New MeshSegment(New MeshNode(0, Me.x(i), Me.y(i), 0), New MeshNode(0, Me.x(i + 1), Me.y(i + 1), 0)), New MeshSegment(New MeshNode(0, xmaxN, ymaxN, 0), New MeshNode(0, xo, yo, 0)))
 
-                ' A collinear overlap (1) or any endpoint contact (2) returns True at once, so
-                ' points on the boundary count as inside.
+                ' A point lying on an edge counts as inside at once. Where the ray only passes
+                ' through a vertex, that vertex is taken as lying on the non-positive side of the
+                ' ray, and an edge along the ray is not counted.
                 If val(0) = 1 Then
                     If xo >= Math.Min(Me.x(i), Me.x(i + 1)) And xo <= Math.Max(Me.x(i), Me.x(i + 1)) And yo >= Math.Min(Me.y(i), Me.y(i + 1)) And yo <= Math.Max(Me.y(i), Me.y(i + 1)) Then Return True
                 ElseIf val(0) = 2 Then
