@@ -161,7 +161,9 @@ Namespace DEEPEX2014
             ' point repeats the first.
             For j = 0 To x.Count - 2
                 Dim test = SegmentsIntersecting(New MeshSegment(New MeshNode(0, x(j), y(j), 0), New MeshNode(0, x(j + 1), y(j + 1), 0)), New MeshSegment(New MeshNode(0, xmmm, ymmm, 0), New MeshNode(0, xo, yo, 0)))
-                ' Codes 1 and 2 are contact with the boundary, which counts as inside at once.
+                ' A point lying on an edge counts as inside at once. Where the ray only passes
+                ' through a vertex, that vertex is taken as lying on the non-positive side of the
+                ' ray, and an edge along the ray is not counted.
                 If test(0) = 1 Then
                     If xo >= Math.Min(x(j), x(j + 1)) And xo <= Math.Max(x(j), x(j + 1)) And yo >= Math.Min(y(j), y(j + 1)) And yo <= Math.Max(y(j), y(j + 1)) Then Return True
                 ElseIf test(0) = 2 Then
