@@ -240,12 +240,12 @@ Partial Module Reports
                         ShowResultLegend = sRESLEg
                         Show_CapacityV = sCAPV
 
+                        g.Dispose()
                         ' Shrinks the 900 px drawing back to myImageSize, for example 900 x 444
                         ' back to 750 x 370.
-                        g.Dispose()
                         Dim bmFull As Bitmap = bm
                         bm = Mod_Math.ResizeImage(bm, myImageSize, True)
-                        If bmFull IsNot bm Then bmFull.Dispose()
+                        bmFull.Dispose()
                         xtraReportBuilder.addImage(0, bm)
                         Dim graphText As String = ""
                         ' The stage name comes from wall 0. vNum is the zero-based stage index.
