@@ -238,13 +238,13 @@ done2:
                     End Try
 
 
-                    ' The image is resized to Sz first and then turned 270 degrees clockwise, so
-                    ' it is placed on the page as 600 wide by 800 tall.
                     g.Dispose()
                     g3.Dispose()
+                    ' The image is resized to Sz first and then turned 270 degrees clockwise, so
+                    ' it is placed on the page as 600 wide by 800 tall.
                     Dim b0 As Bitmap = b
                     b = Mod_Math.ResizeImage(b, Sz, True)
-                    If b IsNot b0 Then b0.Dispose()
+                    b0.Dispose()
                     b.RotateFlip(RotateFlipType.Rotate270FlipNone)
 
                     re.addImage(XtraReportBuilder.ImageAlignment.LEFT, b)
@@ -253,7 +253,7 @@ done2:
                     re.addSpace(SECTION_TITLE_LEFT)
                     Dim b30 As Bitmap = b3
                     b3 = Mod_Math.ResizeImage(b3, Sz, True)
-                    If b3 IsNot b30 Then b30.Dispose()
+                    b30.Dispose()
                     b3.RotateFlip(RotateFlipType.Rotate270FlipNone)
                     re.addImage(XtraReportBuilder.ImageAlignment.LEFT, b3)
                 Else
@@ -407,7 +407,7 @@ done2:
                         Dim b0 As Bitmap = b
                         b = Mod_Math.ResizeImage(b, Sz, True)
                         g.Dispose()
-                        If b IsNot b0 Then b0.Dispose()
+                        b0.Dispose()
 
                         re.addImage(XtraReportBuilder.ImageAlignment.LEFT, b)
                         re.addSpace(6)
