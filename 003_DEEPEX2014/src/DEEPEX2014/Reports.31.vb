@@ -141,10 +141,8 @@ Partial Friend Module Reports
                 Dim CALCULATOR As New MOD_3DCalculator.Calculator3D
                 Dim Number_Of_stages As Integer = CALCULATOR.NumberOfStages(MOD_3D_Project.Project3D.WaleSegments, MOD_3D_Project.Project3D.Anchors3D, MOD_3D_Project.Project3D.Struts3D, MOD_3D_Project.Project3D.WallPerimeters)
 
-                ' The dimension flag is saved, forced on for the plan images, and put back after
-                ' the loop.
-                CF = MOD_DrawDeepEX2D.Show_Dimensions
-
+                ' The dimension flag, saved in CF at the start, is forced on for the plan images
+                ' and put back after the loop, or in the Catch.
                 MOD_DrawDeepEX2D.Show_Dimensions = True
 
                 ' D3_Levels is filled first so that GetUpperBound below has an array to read.
