@@ -231,7 +231,8 @@ Public Class PlotterQuad
         ' The +Sqrt root is taken as eta. For corners (0,0), (2,0), (1,1), (0,1) and the point
         ' (0.75, 0.5), ag = -0.125, aeta = 0.375 and answer2 = 0, so eta = 0, and the other root,
         ' 3, lies outside the element. A negative discriminant makes Math.Sqrt return NaN, and the
-        ' result is then NaN.
+        ' result is then NaN. When ag = 0 (a rectangle, say) the equation is linear and eta =
+        ' -answer2 / aeta.
         answer1 = If(ag = 0, -answer2 / aeta, ((-aeta + Math.Sqrt(aeta ^ 2 - 4 * ag * answer2)) / (2 * ag)))
         ' xi is recovered from x = a1 + a2*xi + a3*eta + a4*xi*eta. In the example above xi = 0,
         ' all four shape functions are 0.25, and the result is the average of the four corners.
