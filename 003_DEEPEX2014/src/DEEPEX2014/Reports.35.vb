@@ -115,6 +115,8 @@ Partial Module Reports
 
             End If
 
+            gr.Dispose()
+
             If RotateHorizontal Then
 
                 ' A 270 degree rotation swaps the bitmap's width and height.
@@ -361,7 +363,7 @@ Partial Module Reports
                 Next
                 nc = tbl.GetUpperBound(1)
 
-                ret.addLine(16, "Lateral soil data points along pile " & sp.Name & " Design section: " & index & ", stage " & MyN, TABLE_TITLE_FONT)
+                ret.addLine(16, "Lateral soil data points along pile " & index & ": " & sp.Name & ", stage " & MyN, TABLE_TITLE_FONT)
                 ret.addTable(0, ColW, tbl, DevExpress.XtraPrinting.BorderSide.All, TABLE_FONT)
                 Return ret.getReport
             Catch ex As Exception
@@ -475,7 +477,7 @@ Partial Module Reports
 
         Dim ret As New XtraReportBuilder
         ' RESULT_VISIBLE is a shared setting changed inside the loop. It is put back at the end of
-        ' a normal run, while the catch returns without restoring it.
+        ' a normal run, and also in the catch before it returns.
         Dim bRes As Integer = FEMresultPlotter.RESULT_VISIBLE
         Try
 
@@ -489,7 +491,7 @@ Partial Module Reports
             Dim FilenameProject As String = MyProjectFilename
             ' Long paths keep the first 5 characters, then "..", then the last 60 characters. For
             ' example, a 100-character name becomes 67 characters.
-            If FilenameProject.Length > 60 Then
+            If FilenameProject.Length > 67 Then
                 FilenameProject = MyProjectFilename.Substring(0, 5) + ".." + MyProjectFilename.Substring(FilenameProject.Length - 60)
             End If
 
@@ -561,6 +563,7 @@ Partial Module Reports
                                 Dim ty As Integer = SECTION_TEXT_HEIGHT
                                 Dim line As Integer = 16
                                 DrawDeepEX2D.UpdateExcavationStages(Project3D, DS, gr, Xc, yc, DS.MyInfo, DS.GlobalXY, L, XoGen, ZoGen - 50, ShowInfoOnSideInReports, ShowAssumptionsOnBottomReports, False, DrawMyResults, dsIndex, TXo, ty, line, False, -1, -1)
+                                gr.Dispose()
 
                             ' The image is resized to X by y and then rotated, so the page image
                             ' comes out 600 wide and 770 tall.
@@ -590,6 +593,7 @@ Partial Module Reports
             FEMresultPlotter.RESULT_VISIBLE = bRes
             Return ret.getReport
         Catch ex As Exception
+            FEMresultPlotter.RESULT_VISIBLE = bRes
             Return Nothing
         End Try
 
