@@ -164,6 +164,7 @@ Partial Module Reports
                         Dim BRUSHMYCIRCLE As Brush = Drawing.Brushes.Orange
                         SoilStatisticalDrawGraph.DrawStatisticalDistributionSetGraph(g, ds, G_WIDTH, G_HEIGHT, G_CANVASWIDTH, G_CANVASHEIGHT,
                                                                                      PenMYCIRCLE, BRUSHMYCIRCLE, MyFontMedium, MyFontLarge, Project3D.GeneralInfo)
+                        g.Dispose()
                         iFig += 1
                         report.addImage(BorderSide.None, myImage)
                         myS = "Figure " + CStr(SectionNumber) + "." + CStr(iFig) + "  Distribution " + ds.Name + " , " + ds.ReturnDescribeParameter
@@ -297,7 +298,9 @@ Partial Module Reports
                 If SoilEquationReferenceList.ImgFileExists(EQ) Then
                     Dim fileName As String = SoilEquationReferenceList.GetImgFileName(EQ)
                     Dim sr As New StreamReader(fileName)
-                    Dim Img As Bitmap = Bitmap.FromStream(sr.BaseStream)
+                    Dim srcImg As Image = Bitmap.FromStream(sr.BaseStream)
+                    Dim Img As Bitmap = New Bitmap(srcImg)
+                    srcImg.Dispose()
                     sr.Close()
                     report.addImage(LEFT_IND, Img)
                 End If
@@ -347,6 +350,7 @@ Partial Module Reports
                     Dim gr As Graphics = Graphics.FromImage(myImage)
                     SoilStatisticalDrawGraph.DrawCustomForReport(gr, DS(IDS), S, CANVAS_G_x, CANVAS_G_y, B(iB), iB, iSPT, MySPT, G_CANVASWIDTH, G_WIDTH, G_HEIGHT,
                        MyFontLarge, MyFontLarge, MyFontSmall, 10, False, 100, S_List, SoilIndex, MySL)
+                    gr.Dispose()
                     report.addImage(0, myImage)
                 Next
 
@@ -372,6 +376,7 @@ Partial Module Reports
                         Dim gr As Graphics = Graphics.FromImage(myImage)
                         SoilStatisticalDrawGraph.DrawCustomForReport(gr, DS(IDS), S, CANVAS_G_x, CANVAS_G_y, B(iB), iB, iSPT, MySPT, G_CANVASWIDTH, G_WIDTH, G_HEIGHT,
                             MyFontLarge, MyFontLarge, MyFontSmall, 10, False, 100, ilist, SoilIndex, MySL)
+                        gr.Dispose()
                         report.addImage(0, myImage)
                         FIG_SUBNUMBER += 1
                         report.addText(BorderSide.None, "Figure " + CStr(FIG_MAIN_NUMBER) + "." + CStr(FIG_SUBNUMBER) + ": Parameter estimates vs. elevation, boring " + B(iB).Name, TABLE_TITLE_FONT)
