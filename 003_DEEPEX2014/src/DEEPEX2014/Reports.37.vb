@@ -116,6 +116,8 @@ Partial Module Reports
                 ' 950.
                 Dim myx As Integer = CInt(TemplateWidth / 2 + 50)
                 g.DrawImage(ImgB, myx, 0)
+                ImgA.Dispose()
+                ImgB.Dispose()
 
                 Dim myYMAX As Double = myGraphA.GraphControl.GraphPane.YAxis.Scale.Max
                 Dim myYMin As Double = myGraphA.GraphControl.GraphPane.YAxis.Scale.Min
@@ -149,12 +151,14 @@ Partial Module Reports
 
                 ' Only this page type is wrapped in the info rectangle. The polar pages add the
                 ' bare bitmap.
-                Call RPB.addImage(0, Reports.Utils.insertInfoRectangle(b, SiteMasterLangFile.lstr(100), MyS.myPrefs.Engineer, MyS.myPrefs.RegistredTo, Reports.Utils.infoRectOwner(), Reports.Utils.infoRectVersion, MySite.MyFileDir, Date.Now.ToShortDateString, True))
+                Call RPB.addImage(0, Reports.Utils.insertInfoRectangle(b, SiteMasterLangFile.lstr(100), MyS.myPrefs.Engineer, MyS.myPrefs.RegistredTo, Reports.Utils.infoRectOwner(), Reports.Utils.infoRectVersion, MyS.MyFileDir, Date.Now.ToShortDateString, True))
 
                 Return RPB.getReport
             Catch ex As Exception
 
                 Return Nothing
+            Finally
+                g.Dispose()
             End Try
 
         End Function
@@ -246,6 +250,8 @@ Partial Module Reports
             Catch ex As Exception
 
                 Return Nothing
+            Finally
+                g.Dispose()
             End Try
         End Function
 
@@ -327,6 +333,8 @@ Partial Module Reports
             Catch ex As Exception
 
                 Return Nothing
+            Finally
+                g.Dispose()
             End Try
         End Function
 
@@ -337,7 +345,7 @@ Partial Module Reports
         Public Shared Sub DrawBasicInclInfo(ByRef gr As Graphics, ByRef I As MOD_InclinoViewer.Inclino, ByRef xo As Integer, ByRef yo As Integer, ByRef MyFont As Font, ByRef Type As Integer, ByRef Zindex As Integer, Optional ByVal SCL As Double = 1.0)
 
             Dim Myttl As String
-            Dim myB As Brush = New SolidBrush(Color.Black)
+            Dim myB As Brush = Brushes.Black
 
             Dim MyYl As Integer = yo
             Dim myinc = CInt(12 * SCL)
