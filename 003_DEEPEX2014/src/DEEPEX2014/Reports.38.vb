@@ -69,7 +69,7 @@ Partial Module Reports
                 ' produced.
                 If (MyS.MyKeyPlan IsNot Nothing) Then
                     Try
-                        MyS.MyKeyPlan.DrawMyKeyImage(g, MySite, 1, True, 150, 650, True, MyIndex, False, MyS.myPrefs)
+                        MyS.MyKeyPlan.DrawMyKeyImage(g, MyS, 1, True, 150, 650, True, MyIndex, False, MyS.myPrefs)
                     Catch ex As Exception
                     End Try
                 End If
@@ -139,7 +139,7 @@ Partial Module Reports
             GraphRate.BorderStyle = System.Windows.Forms.BorderStyle.None
             GraphRate.GraphControl.GraphPane.Border.IsVisible = False
 
-            MOD_InclinoGraphController.InclinoGraphGenerator.GenerateTimeGraphsForInclinometersZone(GraphRate, MySite.Inclinometers, 0, 5)
+            MOD_InclinoGraphController.InclinoGraphGenerator.GenerateTimeGraphsForInclinometersZone(GraphRate, MyS.Inclinometers, 0, 5)
             x = GraphRate.GraphControl.GetImage
             g.DrawImage(x, 0, 0)
 
@@ -148,7 +148,7 @@ Partial Module Reports
 
             ' If myCrit stays Nothing, the critical-graph strip is left out of the report
             ' entirely.
-            MySite.GenerateCriticalInclinometerList(5, MySite.Inclinometers, 0, myCrit, 2)
+            MyS.GenerateCriticalInclinometerList(5, MyS.Inclinometers, 0, myCrit, 2)
 
             If myCrit Is Nothing = False Then
                 Dim NameFontspec As New ZedGraph.FontSpec("Arial", 16, Color.Black, False, False, False)
@@ -177,7 +177,7 @@ Partial Module Reports
                     ' a skipped entry leaves an empty slot rather than closing the gap.
                     If myCrit(i) >= 0 Then
 
-                        myGraph.GraphTitle = MySite.Inclinometers(myCrit(i)).Name
+                        myGraph.GraphTitle = MyS.Inclinometers(myCrit(i)).Name
                         myGraph.Height = 300
                         myGraph.Width = CInt(myWidth / 4)
 
@@ -186,7 +186,7 @@ Partial Module Reports
 
                         myGraph.BorderStyle = System.Windows.Forms.BorderStyle.None
                         myGraph.GraphControl.GraphPane.Border.IsVisible = False
-                        InclinoGraphGenerator.GenerateGraphsAA_ROT(myGraph, MySite.Inclinometers(myCrit(i)), MyS.myPrefs)
+                        InclinoGraphGenerator.GenerateGraphsAA_ROT(myGraph, MyS.Inclinometers(myCrit(i)), MyS.myPrefs)
 
                         ' Sizes are applied again after the graph is generated, just before
                         ' capture, so GetImage uses these dimensions.
@@ -258,7 +258,7 @@ Partial Module Reports
         End Function
 
         Public Shared Function getPlanDxfImage(ByRef MyS As Saite, pixelWidth As Integer, pixelHeight As Integer, Optional viewportName As String = "exportViewport") As Bitmap
-            Dim bmp As Bitmap = MyS.drState.parentProject.getViewportBitmap(MySite.drState.parentProject.getViewportByName(viewportName), pixelWidth, pixelHeight)
+            Dim bmp As Bitmap = MyS.drState.parentProject.getViewportBitmap(MyS.drState.parentProject.getViewportByName(viewportName), pixelWidth, pixelHeight)
             Return bmp
         End Function
 
@@ -282,7 +282,9 @@ Partial Module Reports
 
             g.DrawImage(MyImage, 0, 0)
 
-            MyS.MySitePlan.DrawMyPlanImage(g, MySite, MyScale, False, 0, 0, False, True, True, False, Nothing, MyS.myPrefs)
+            MyS.MySitePlan.DrawMyPlanImage(g, MyS, MyScale, False, 0, 0, False, True, True, False, Nothing, MyS.myPrefs)
+            g.Dispose()
+            If MyImage IsNot MyS.MySitePlan.ImageTemp Then MyImage.Dispose()
             Return bMap
 
         End Function
@@ -401,11 +403,13 @@ Partial Module Reports
                 ' empty file yields only the section title.
                 MyDexXtraReportBuilder.addLine(0, myStr, TABLE_FONT)
             End While
+            FileClose(103)
 
             Return MyDexXtraReportBuilder.getReport
 
 
 RunError:
+            FileClose(103)
             Exit Function
 
         End Function
