@@ -85,6 +85,7 @@ Partial Module Reports
 
                 g1.Clear(Color.White)
                 g1.DrawImage(myb, 0, top)
+                myb.Dispose()
 
                 ' The next graph starts 50 px above the picker's full height so the two stack
                 ' closely. For example, 0 + 500 - 50 = 450.
@@ -109,6 +110,7 @@ Partial Module Reports
 
                 Dim MyB4 As Image = g4.GraphControl.GetImage()
                 g1.DrawImage(MyB4, 0, top)
+                MyB4.Dispose()
                 top = top + g4.Height
 
 
@@ -138,6 +140,7 @@ Partial Module Reports
 
                 Dim MyB01 As Image = g01.GraphControl.GetImage()
                 g2.DrawImage(MyB01, 0, top)
+                MyB01.Dispose()
 
                 ' Offset for the B-axis graph is 450 - 50 = 400. Its 440 px control then ends at
                 ' 840, inside the 870 px bitmap.
@@ -161,6 +164,7 @@ Partial Module Reports
 
                 Dim MyB02 As Image = g02.GraphControl.GetImage()
                 g2.DrawImage(MyB02, 0, top)
+                MyB02.Dispose()
 
                 top = top + g02.Height
 
@@ -194,6 +198,7 @@ Partial Module Reports
 
                 Dim MyB5 As Image = g5.GraphControl.GetImage()
                 g3.DrawImage(MyB5, 0, top)
+                MyB5.Dispose()
                 top = top + g5.Height - 50
 
                 MyBuild.addImage(0, b3)
@@ -223,7 +228,7 @@ Partial Module Reports
 
                     g0.Height = 600
                     g0.Width = TemplateWidth
-                    g0.GraphControl.Height = g.Height - gap
+                    g0.GraphControl.Height = g0.Height - gap
                     g0.GraphControl.Width = TemplateWidth - 50
 
 
@@ -232,7 +237,7 @@ Partial Module Reports
                     g0.GraphControl.GraphPane.Border.Color = Color.White
                     g0.GraphControl.GraphPane.Border.IsVisible = False
 
-                    Call MOD_SENSOR_GRAPHS.SensorGraphGenerator.UpdateTiltMeterGraphs(MyS.Sensors, 2, g, False, IncludeAll)
+                    Call MOD_SENSOR_GRAPHS.SensorGraphGenerator.UpdateTiltMeterGraphs(MyS.Sensors, 2, g0, False, IncludeAll)
                     g0.GraphTitle = "Tiltmeters: Vector Angle Change 3D (deg)"
 
                     g0.GraphControl.GraphPane.Border.IsVisible = False
@@ -245,9 +250,14 @@ Partial Module Reports
                     Dim g00 As Graphics = Graphics.FromImage(CType(b0, System.Drawing.Image))
                     g00.Clear(Color.White)
 
+                    top = 0
+
                     g00.DrawImage(my0, 0, top)
+                    my0.Dispose()
+                    g00.Dispose()
 
                     MyBuild.addImage(0, b0)
+                    g0.Dispose()
 
                 End If
 
@@ -258,6 +268,15 @@ Partial Module Reports
 
             Catch ex As Exception
                 Return Nothing
+            Finally
+                g1.Dispose()
+                g2.Dispose()
+                g3.Dispose()
+                g.Dispose()
+                g5.Dispose()
+                g01.Dispose()
+                g02.Dispose()
+                g4.Dispose()
             End Try
 
 
