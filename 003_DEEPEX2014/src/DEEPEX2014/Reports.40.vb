@@ -71,6 +71,7 @@ Partial Module Reports
                 ' DrawImage, or it would wipe that chart.
                 gfxPressureCells.Clear(Color.White)
                 gfxPressureCells.DrawImage(imgPressureCellVsDateGraph, 0, yPosn)
+                imgPressureCellVsDateGraph.Dispose()
                 ' The second chart is drawn 450 px down (500 - 50), so it starts 50 px above where
                 ' the first picker's full height would end. Changing either chart height means
                 ' revisiting this offset and the 870 px bitmap height together.
@@ -100,6 +101,7 @@ Partial Module Reports
                 PressureCellsVsTempGraph.GraphControl.GraphPane.Border.Color = Color.White
                 Dim imgPressureCellsTemp As Image = PressureCellsVsTempGraph.GraphControl.GetImage
                 gfxPressureCells.DrawImage(imgPressureCellsTemp, 0, yPosn)
+                imgPressureCellsTemp.Dispose()
                 ' The cursor now sits at 900 (450 + 450). Nothing is drawn after this point.
                 yPosn += PressureCellsVsTempGraph.Height
                 '#######################################################################################################
@@ -115,6 +117,10 @@ Partial Module Reports
                 ' GetImage, is swallowed. The method returns Nothing instead of a report, so
                 ' callers must check for Nothing before adding this section.
                 InsertPressureCellGraphs = Nothing
+            Finally
+                gfxPressureCells.Dispose()
+                PressureCellVsDateGraph.Dispose()
+                PressureCellsVsTempGraph.Dispose()
             End Try
         End Function
 
@@ -128,7 +134,7 @@ Partial Module Reports
 
             Try
 
-                Dim tblPressureCells As String(,) = SensorCollection.GenerateTable_PressureCells(MySite.Sensors)
+                Dim tblPressureCells As String(,) = SensorCollection.GenerateTable_PressureCells(MyS.Sensors)
 
                 ' GetUpperBound(0) is the last index of the first dimension, not a count. With 6
                 ' columns it returns 5, and widthsArr(numColumns) then holds the 6 entries 0 to 5.
@@ -214,6 +220,7 @@ Partial Module Reports
                 ' chart is drawn.
                 gfxExt.Clear(Color.White)
                 gfxExt.DrawImage(imgExtensometerDisplacementGraph, 0, yPosn)
+                imgExtensometerDisplacementGraph.Dispose()
                 ' Same offset as the pressure cell section: the second chart starts at y = 450.
                 yPosn += ExtensometerDisplacementGraph.Height - 50
                 '#######################################################################################################
@@ -238,6 +245,7 @@ Partial Module Reports
                 ExtensometerDisplacementGraph2.GraphControl.GraphPane.Border.Color = Color.White
                 Dim imgExtensometerDisplacementGraph2 As Image = ExtensometerDisplacementGraph2.GraphControl.GetImage
                 gfxExt.DrawImage(imgExtensometerDisplacementGraph2, 0, yPosn)
+                imgExtensometerDisplacementGraph2.Dispose()
                 yPosn += ExtensometerDisplacementGraph2.Height
                 '#######################################################################################################
                 MyReportBldr.addImage(0, bmpExt)
@@ -247,6 +255,10 @@ Partial Module Reports
 
             Catch ex As Exception
                 InsertExtensometerMeterGraphs = Nothing
+            Finally
+                gfxExt.Dispose()
+                ExtensometerDisplacementGraph.Dispose()
+                ExtensometerDisplacementGraph2.Dispose()
             End Try
         End Function
 
@@ -332,6 +344,7 @@ Partial Module Reports
                 Dim imgThermalStringVsDateGraph As Image = ThermalStringVsDateGraph.GraphControl.GetImage
                 gfxThermal.Clear(Color.White)
                 gfxThermal.DrawImage(imgThermalStringVsDateGraph, 0, yPosn)
+                imgThermalStringVsDateGraph.Dispose()
                 ' The second chart starts at y = 450 (500 - 50).
                 yPosn += ThermalStringVsDateGraph.Height - 50
                 '#######################################################################################################
@@ -362,6 +375,7 @@ Partial Module Reports
                 ThermalStringVsTemperatureGraph.GraphControl.GraphPane.Border.Color = Color.White
                 Dim imgThermalStringVsTemporatureGraph As Image = ThermalStringVsTemperatureGraph.GraphControl.GetImage
                 gfxThermal.DrawImage(imgThermalStringVsTemporatureGraph, 0, yPosn)
+                imgThermalStringVsTemporatureGraph.Dispose()
                 yPosn += ThermalStringVsTemperatureGraph.Height
                 '#######################################################################################################
                 MyReportBldr.addImage(0, bmpThermal)
@@ -371,6 +385,10 @@ Partial Module Reports
 
             Catch ex As Exception
                 InsertThermalStringGraphs = Nothing
+            Finally
+                gfxThermal.Dispose()
+                ThermalStringVsDateGraph.Dispose()
+                ThermalStringVsTemperatureGraph.Dispose()
             End Try
         End Function
 
@@ -455,6 +473,7 @@ Partial Module Reports
                 Dim imgStress3DDate As Image = Stress3DDate.GraphControl.GetImage
                 gfx3DStress.Clear(Color.White)
                 gfx3DStress.DrawImage(imgStress3DDate, 0, yPosn)
+                imgStress3DDate.Dispose()
                 ' The second chart starts at y = 450 (500 - 50).
                 yPosn += Stress3DDate.Height - 50
                 '#######################################################################################################
@@ -483,6 +502,7 @@ Partial Module Reports
                 Stress3DPosition.GraphControl.GraphPane.Border.Color = Color.White
                 Dim imgStress3DPosition As Image = Stress3DPosition.GraphControl.GetImage
                 gfx3DStress.DrawImage(imgStress3DPosition, 0, yPosn)
+                imgStress3DPosition.Dispose()
                 yPosn += Stress3DPosition.Height
                 '#######################################################################################################
                 MyReportBldr.addImage(0, bmp3DStress)
@@ -492,6 +512,10 @@ Partial Module Reports
 
             Catch ex As Exception
                 Insert3D_StressGraphs = Nothing
+            Finally
+                gfx3DStress.Dispose()
+                Stress3DDate.Dispose()
+                Stress3DPosition.Dispose()
             End Try
         End Function
 
