@@ -55,6 +55,7 @@ Partial Module Reports
                 ' chart is drawn.
                 MyG.Clear(Color.White)
                 MyG.DrawImage(B, 0, Yimage)
+                B.Dispose()
                 ' The next chart starts 50 px above the bottom of this one: 0 + 500 - 50 = 450.
                 Yimage = Yimage + MyS1.Height - 50
 
@@ -77,6 +78,7 @@ Partial Module Reports
                 MyS2.GraphControl.GraphPane.Border.Color = Color.White
                 Dim C As Image = MyS2.GraphControl.GetImage
                 MyG.DrawImage(C, 0, Yimage)
+                C.Dispose()
                 Yimage = Yimage + MyS2.Height
                 ' Both charts go into the report as one image, added only after both are drawn.
                 MyXRBuilder.addImage(0, MyB)
@@ -84,6 +86,8 @@ Partial Module Reports
                 Return MyXRBuilder.getReport
             Catch ex As Exception
                 Return Nothing
+            Finally
+                MyG.Dispose()
             End Try
         End Function
 
@@ -150,12 +154,15 @@ Partial Module Reports
                 Dim B As Image = MyS1.GraphControl.GetImage
                 MyG.Clear(Color.White)
                 MyG.DrawImage(B, 0, Yimage)
+                B.Dispose()
                 Yimage = Yimage + MyS1.Height - 50
                 MyXRBuilder.addImage(0, MyB)
 
                 Return MyXRBuilder.getReport
             Catch ex As Exception
                 Return Nothing
+            Finally
+                MyG.Dispose()
             End Try
         End Function
 
@@ -222,6 +229,7 @@ Partial Module Reports
                 Dim B As Image = MyS1.GraphControl.GetImage
                 MyG.Clear(Color.White)
                 MyG.DrawImage(B, 0, Yimage)
+                B.Dispose()
                 ' The force chart starts 50 px above the bottom of the strain chart: 0 + 500 - 50
                 ' = 450.
                 Yimage = Yimage + MyS1.Height - 50
@@ -246,6 +254,7 @@ Partial Module Reports
                 MyS2.GraphControl.GraphPane.Border.Color = Color.White
                 Dim C As Image = MyS2.GraphControl.GetImage
                 MyG.DrawImage(C, 0, Yimage)
+                C.Dispose()
                 Yimage = Yimage + MyS2.Height
 
                 'S3
@@ -255,6 +264,7 @@ Partial Module Reports
                 ' A separate bitmap starts the second page, so it is drawn from the top again.
                 Dim MyB2 As New Bitmap(TemplateWidth, 870)
                 Dim MyG2 As Graphics = Graphics.FromImage(MyB2)
+                MyG2.Clear(Color.White)
 
                 sep = 10
                 Yimage = 0
@@ -273,6 +283,7 @@ Partial Module Reports
                 MyS3.GraphControl.GraphPane.Border.Color = Color.White
                 Dim D As Image = MyS3.GraphControl.GetImage
                 MyG2.DrawImage(D, 0, Yimage)
+                D.Dispose()
                 ' The force chart is placed with no overlap: 0 + 450 = 450.
                 Yimage = Yimage + MyS3.Height
 
@@ -292,12 +303,16 @@ Partial Module Reports
                 MyS4.GraphControl.GraphPane.Border.Color = Color.White
                 Dim E As Image = MyS4.GraphControl.GetImage
                 MyG2.DrawImage(E, 0, Yimage)
+                E.Dispose()
+                MyG2.Dispose()
                 MyXRBuilder.addImage(0, MyB2)
 
                 Return MyXRBuilder.getReport
 
             Catch ex As Exception
                 Return Nothing
+            Finally
+                MyG.Dispose()
             End Try
         End Function
 
@@ -336,12 +351,15 @@ Partial Module Reports
                 Dim B As Image = MyS1.GraphControl.GetImage
                 MyG.Clear(Color.White)
                 MyG.DrawImage(B, 0, Yimage)
+                B.Dispose()
                 Yimage = Yimage + MyS1.Height - 50
                 MyXRBuilder.addImage(0, MyB)
 
                 Return MyXRBuilder.getReport
             Catch ex As Exception
                 Return Nothing
+            Finally
+                MyG.Dispose()
             End Try
         End Function
 
