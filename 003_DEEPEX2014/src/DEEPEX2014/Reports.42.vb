@@ -149,6 +149,7 @@ Partial Module Reports
                     Dim ShowAxes_OLD As Boolean = ShowAxes
                     Dim ShowGrid_OLD As Boolean = ShowGrid
                     Dim ShowResultLegend_OLD As Boolean = ShowResultLegend
+                    Try
 
                     'set PLOT
 
@@ -245,9 +246,13 @@ Partial Module Reports
                         myFMh = myFMh
                         myFw = myFw
 
+                        TG.Dispose()
+
                         ' The bitmap is brought back to the unscaled myEps size, as described
                         ' above.
+                        Dim unscaledBmp As System.Drawing.Bitmap = aBmp
                         aBmp = ResizeImage(aBmp, myEps, True) '12/14/11
+                        If unscaledBmp IsNot aBmp Then unscaledBmp.Dispose()
 
                         rb.addImage(0, aBmp)
                         ' A gap of 6 follows each sketch so that consecutive images do not touch.
@@ -255,6 +260,7 @@ Partial Module Reports
 
                     Next
 
+                    Finally
                     'restore settings
 
                     Show_Soil_CF = Show_Soil_CF_OLD
@@ -288,6 +294,7 @@ Partial Module Reports
                     ShowAxes = ShowAxes_OLD
                     ShowGrid = ShowGrid_OLD
                     ShowResultLegend = ShowResultLegend_OLD '09/04/13
+                    End Try
 
                 End If
 
@@ -392,6 +399,7 @@ Partial Module Reports
                     Dim ShowAxes_OLD As Boolean = ShowAxes
                     Dim ShowGrid_OLD As Boolean = ShowGrid
                     Dim ShowResultLegend_OLD As Boolean = ShowResultLegend
+                    Try
 
                     'set PLOT
 
@@ -478,13 +486,18 @@ Partial Module Reports
                         myFMh = myFMh
                         myFw = myFw
 
+                        TG.Dispose()
+
+                        Dim unscaledBmp As System.Drawing.Bitmap = aBmp
                         aBmp = ResizeImage(aBmp, myEps, True) '12/14/11
+                        If unscaledBmp IsNot aBmp Then unscaledBmp.Dispose()
 
                         rb.addImage(0, aBmp)
                         rb.addSpace(6)
 
                     Next
 
+                    Finally
                     'restore settings
 
                     Show_Soil_CF = Show_Soil_CF_OLD
@@ -518,6 +531,7 @@ Partial Module Reports
                     ShowAxes = ShowAxes_OLD
                     ShowGrid = ShowGrid_OLD
                     ShowResultLegend = ShowResultLegend_OLD '09/04/13
+                    End Try
 
                 End If
 
@@ -637,6 +651,8 @@ Partial Module Reports
                             TG.FillRectangle(Brushes.White, 0, 0, 3, grfCTRL.GraphControl.Height)
                             TG.FillRectangle(Brushes.White, 0, grfCTRL.GraphControl.Height - 2, grfCTRL.GraphControl.Width, grfCTRL.GraphControl.Height)
                             TG.FillRectangle(Brushes.White, grfCTRL.Width - 2, 0, grfCTRL.GraphControl.Width, grfCTRL.GraphControl.Height)
+                            TG.Dispose()
+                            grfCTRL.Dispose()
 
                             rb.addImage(0, aBmp)
 
@@ -678,6 +694,8 @@ Partial Module Reports
                             TG2.FillRectangle(Brushes.White, 0, 0, 3, grfCTRl2.GraphControl.Height)
                             TG2.FillRectangle(Brushes.White, 0, grfCTRl2.GraphControl.Height - 2, grfCTRl2.GraphControl.Width, grfCTRl2.GraphControl.Height)
                             TG2.FillRectangle(Brushes.White, grfCTRl2.Width - 2, 0, grfCTRl2.GraphControl.Width, grfCTRl2.GraphControl.Height)
+                            TG2.Dispose()
+                            grfCTRl2.Dispose()
 
                             rb.addImage(0, aBmp2)
 
@@ -723,7 +741,7 @@ Partial Module Reports
                 ' One subreport is added for each tunnel instance, in list order. An empty list
                 ' still gives a built, empty report, not Nothing.
                 For Each ti In DS.TunnelInstances
-                    Dim tunRp As DevExpress.XtraReports.UI.XtraReport = TunnelInstanceResultsSegmentalResults(P3, ti, DS, True)
+                    Dim tunRp As DevExpress.XtraReports.UI.XtraReport = TunnelInstanceResultsSegmentalResults(P3, ti, DS, InsertImages)
                     ' A tunnel whose report comes back as Nothing is skipped, so the other tunnels
                     ' are still included.
                     If tunRp IsNot Nothing Then
