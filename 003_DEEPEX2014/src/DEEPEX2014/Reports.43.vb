@@ -283,6 +283,7 @@ Partial Module Reports
             MOD_Statistics.DrawStatisticalGraphCompleteForReports(G, TypeGraph, MyWidth, MyHeight, val, ConfLev, EnvMax, datExt, X_AXIS, Y_AXIS, _
             MARGIN_RIGHT, MARGIN_UP, MinPer, SAFETY, X_MIN_ENV, X_MAX_ENV, DS.ProjectInfo.UnitSystem, ID, maxC)
 
+            G.Dispose()
             Return PIC
 
 
@@ -384,8 +385,7 @@ Partial Module Reports
                 Dim GCA As correlationControl.CorrelationValuePicker = New correlationControl.CorrelationValuePicker()
 
 
-                ' Type 6 (pMin) uses HDD_2D_Graph in both branches, because HDD_3D_Graph has no
-                ' case for 6.
+                ' Type 6 (pMin) uses the same graph routine as the other curves of each branch.
                 If is2D Then
                     HDD_2D_Graph(GCA, 0, o.MyN, o, MyI, Drawing.Color.Red, False)
                     ' ForceYTitleAxis is omitted here, so it takes its default of False.
@@ -400,7 +400,7 @@ Partial Module Reports
                     HDD_3D_Graph(GCA, 1, o.MyN, o, MyI, Drawing.Color.Brown, , 0)
                     HDD_3D_Graph(GCA, 2, o.MyN, o, MyI, Drawing.Color.Black, False, 6)
                     HDD_3D_Graph(GCA, 3, o.MyN, o, MyI, Drawing.Color.Blue, False, 0)
-                    HDD_2D_Graph(GCA, 6, o.MyN, o, MyI, Drawing.Color.Violet, False, 0)
+                    HDD_3D_Graph(GCA, 6, o.MyN, o, MyI, Drawing.Color.Violet, False, 0)
                 End If
 
                 ' The title is set after all curves are added and before the image is taken.
@@ -471,7 +471,7 @@ Partial Module Reports
         End Sub
 
         ''' <summary>
-        ''' Types other than 0 to 3 leave y at zero with the caption "Stage N".
+        ''' Types other than 0 to 3 and 6 leave y at zero with the caption "Stage N".
         ''' </summary>
         Public Shared Sub HDD_3D_Graph(ByRef c As correlationControl.CorrelationValuePicker, ByRef MyType As Integer, ByRef MyN As Integer, ByRef o As MOD_MicroTunnelHYDcalculator.HydFractureStageResults, ByRef MyI As MODprojectInfo.ProjectInformation, ByVal MyColor As Drawing.Color, Optional ByVal ForceYTitleAxis As Boolean = False, Optional ByVal MarkStyle As Integer = 3)
             If MyType < 0 Then Exit Sub
@@ -511,6 +511,10 @@ Partial Module Reports
                         y(i) = o.PT(i).u
                     Next
                     tit = "u.water"
+
+                Case = 6
+                    o.ReturnResultXY(x, y, MyType)
+                    tit = "pMin"
             End Select
             ' The x values from PT.X above are replaced by the running path length. Distances of 5
             ' and 12 between points give x = 0, 5, 17. At least one point is required, because
