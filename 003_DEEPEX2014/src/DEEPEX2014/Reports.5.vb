@@ -101,7 +101,7 @@ Partial Module Reports
                             ' Infinity and wins this comparison, while 0/0 gives NaN and never
                             ' does. Only an exception, such as an index past the end of a result
                             ' array, reaches the Catch.
-                            If (fsM > RTwmb) Then
+                            If (Not maxWH(jmp) < 0 AndAlso fsM > RTwmb) Then
                                 maxWH(jmp) = jj
                                 RTwmb = fsM
                             End If
@@ -114,7 +114,7 @@ Partial Module Reports
                                 fsM = Math.Abs(DS.Staging(jmp).RT_Wal.Vheel(jj) / DS.Staging(jmp).RT_Wal.VcapHeel(jj))
 
                             End If
-                            If (fsM > RTwvb) Then
+                            If (Not maxSH(jmp) < 0 AndAlso fsM > RTwvb) Then
                                 maxSH(jmp) = jj
                                 RTwvb = fsM
                             End If
@@ -132,7 +132,7 @@ Partial Module Reports
                                 fsM = Math.Abs(DS.Staging(jmp).RT_Wal.Mtoe(jj) / DS.Staging(jmp).RT_Wal.MCapToe(jj))
 
                             End If
-                            If (fsM > RTwmt) Then
+                            If (Not maxWT(jmp) < 0 AndAlso fsM > RTwmt) Then
                                 maxWT(jmp) = jj
                                 RTwmt = fsM
                             End If
@@ -145,7 +145,7 @@ Partial Module Reports
                                 fsM = Math.Abs(DS.Staging(jmp).RT_Wal.Vtoe(jj) / DS.Staging(jmp).RT_Wal.VcapToe(jj))
 
                             End If
-                            If (fsM > RTwvt) Then
+                            If (Not maxST(jmp) < 0 AndAlso fsM > RTwvt) Then
                                 maxST(jmp) = jj
                                 RTwvt = fsM
                             End If
@@ -260,7 +260,7 @@ Partial Module Reports
                                         fsM = Math.Abs(DS.Staging(jmp).RT_Wal.Mheel(jj) / DS.Staging(jmp).RT_Wal.McapHeel(jj))
 
                                     End If
-                                    If (fsM > RTwmb) Then
+                                    If (Not maxWH(jmp) < 0 AndAlso fsM > RTwmb) Then
                                         maxWH(jmp) = jj
                                         RTwmb = fsM
                                     End If
@@ -273,7 +273,7 @@ Partial Module Reports
                                         fsM = Math.Abs(DS.Staging(jmp).RT_Wal.Vheel(jj) / DS.Staging(jmp).RT_Wal.VcapHeel(jj))
 
                                     End If
-                                    If (fsM > RTwvb) Then
+                                    If (Not maxSH(jmp) < 0 AndAlso fsM > RTwvb) Then
                                         maxSH(jmp) = jj
                                         RTwvb = fsM
                                     End If
@@ -291,7 +291,7 @@ Partial Module Reports
                                         fsM = Math.Abs(DS.Staging(jmp).RT_Wal.Mtoe(jj) / DS.Staging(jmp).RT_Wal.MCapToe(jj))
 
                                     End If
-                                    If (fsM > RTwmt) Then
+                                    If (Not maxWT(jmp) < 0 AndAlso fsM > RTwmt) Then
                                         maxWT(jmp) = jj
                                         RTwmt = fsM
                                     End If
@@ -304,7 +304,7 @@ Partial Module Reports
                                         fsM = Math.Abs(DS.Staging(jmp).RT_Wal.Vtoe(jj) / DS.Staging(jmp).RT_Wal.VcapToe(jj))
 
                                     End If
-                                    If (fsM > RTwvt) Then
+                                    If (Not maxST(jmp) < 0 AndAlso fsM > RTwvt) Then
                                         maxST(jmp) = jj
                                         RTwvt = fsM
                                     End If
@@ -558,7 +558,7 @@ Partial Module Reports
                     If (DS.Staging(jmp).RT_Wal.useUserPTS = False) Then
 
 
-                        If (DS.Staging(jmp).RT_Wal.UseHeel) Then
+                        If (DS.Staging(jmp).RT_Wal.UseHeel AndAlso maxSH(jmp) >= 0) Then
                             ' The stage chosen by the shear ratio search selects which heel shear
                             ' and capacity are printed.
                             Q = Math.Round(Math.Abs(DS.Staging(jmp).RT_Wal.Vheel(maxSH(jmp))), 1)
@@ -725,6 +725,7 @@ Partial Module Reports
         Dim Vpfail As Double = 100
         jOff = 0
         For jj = 0 To DS.GetNumberOfWalls
+            jmp = jj
 
             ' jOff counts walls whose type differs from wall 0, and each such wall moves one
             ' column right. With two walls of different types, wall 0 lands in column 2, wall 1 in
@@ -817,6 +818,7 @@ Partial Module Reports
             ' With springs, row 6 is relabelled and overwritten by the mobilised passive factor.
             ' That factor starts at 100, so the shown value never exceeds 100.
             If (DS.UseSprings) Then
+                Vpfail = 100
 
                 If (jmp = 0) Then
                     For j4 As Integer = 0 To DS.GetNumberOfStages()
