@@ -23,9 +23,9 @@ Partial Module Reports
                 Dim label As XRLabel
                 Dim tempStr As String
                 Dim filePath As String = ModMain.MyProjectFilename
-                ' Paths longer than 60 characters keep the first 5 and the last 60 characters with
+                ' Paths longer than 67 characters keep the first 5 and the last 60 characters with
                 ' ".." between them; a 100-character path becomes 67 characters.
-                If filePath.Length > 60 Then filePath = ModMain.MyProjectFilename.Substring(0, 5) + ".." + ModMain.MyProjectFilename.Substring(filePath.Length - 60)
+                If filePath.Length > 67 Then filePath = ModMain.MyProjectFilename.Substring(0, 5) + ".." + ModMain.MyProjectFilename.Substring(filePath.Length - 60)
                 Dim nStgs, i As Integer
                 Dim subArray(,) As String
                 Dim DS As DesignSection
@@ -551,6 +551,8 @@ Partial Module Reports
                     DS.GlobalXY.UseAutoScale = bGraphAutoscale
                     DS.GlobalXY.UseAutoScaleX = bGraphAutoscaleX
                     DS.GlobalXY.UseAutoScaleY = bGraphAutoscaleY
+
+                    grBig.Dispose()
 
                     ' Rotating by 270 degrees swaps width and height, turning the 1440 x 1280
                     ' bitmap into 1280 x 1440 before it is placed.
