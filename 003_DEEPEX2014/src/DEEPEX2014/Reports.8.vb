@@ -317,7 +317,7 @@ Partial Module Reports
             Dim myRep As New XtraReportBuilder
             Try
                 Dim myimage As New System.Drawing.Bitmap(622, 780)
-                Dim gr As Graphics = Graphics.FromImage(myimage)
+                Using gr As Graphics = Graphics.FromImage(myimage)
                 Dim MyfileName As String = MyProjectFilename
                 ' Long paths keep the first 5 and last 60 characters joined by "..". For example,
                 ' a 100 character path becomes 5 + 2 + 60 = 67 characters.
@@ -331,6 +331,7 @@ Partial Module Reports
                 ' company, shortened file name and today's date. Otherwise the plain drawing is
                 ' added.
                 If useInfoRectInSketches Then myRep.addImage(0, Utils.insertInfoRectangle(myimage, Project3D.DesignSections(dsIndex).Staging(0).S(stIndex).Name, Project3D.GeneralInfo.Engineer, Project3D.GeneralInfo.Company, Utils.infoRectOwner, Utils.infoRectVersion, MyfileName, System.DateTime.Now.ToShortDateString, OptUseBasicInfo)) Else myRep.addImage(0, myimage)
+                End Using
                 Return myRep.getReport
             Catch ex As Exception
                 Return Nothing
