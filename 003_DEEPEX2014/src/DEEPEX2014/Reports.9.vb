@@ -35,7 +35,7 @@ Partial Module Reports
                 Dim fileName As String = MyProjectFilename
                 ' Long project paths keep their first 5 and last 60 characters around "..". For
                 ' example, a 100-character path becomes 5 + 2 + 60 = 67 characters.
-                If fileName.Length > 60 Then fileName = MyProjectFilename.Substring(0, 5) & ".." & MyProjectFilename.Substring(fileName.Length - 60)
+                If fileName.Length > 67 Then fileName = MyProjectFilename.Substring(0, 5) & ".." & MyProjectFilename.Substring(fileName.Length - 60)
 
                 ' Assumptions are left off the sketch because they are printed as a separate table
                 ' near the end of the report.
@@ -125,6 +125,7 @@ Partial Module Reports
                     If VersionIsExtendedDEMO = True Then
                         DrawDeepEX2D.DrawExtendedModeNote(ap, ds.GlobalXY, 0, 50, ds.ProjectInfo, 25)
                     End If
+                    ap.Dispose()
 
                     Show_Envelopes = oldEnv
                     Show_KpKaValues = oldKpKa
