@@ -134,12 +134,13 @@ Partial Module Reports
                         If T.IsActive(i) Then
                             If T.Mmax(i) <> 0 Then
 
-                                Dim Figure As New Bitmap(FigW, FigH)
-                                Dim FigureGraphics As Graphics = System.Drawing.Graphics.FromImage(Figure)
                                 Dim FigurePen As Pen = New Pen(Color.Black, 1)
-                                FigureGraphics.Clear(Color.White)
 
                                 For Each JointResult In T.JointResults
+
+                                    Dim Figure As New Bitmap(FigW, FigH)
+                                    Dim FigureGraphics As Graphics = System.Drawing.Graphics.FromImage(Figure)
+                                    FigureGraphics.Clear(Color.White)
 
                                     MOD_DrawDeepEX2D.DrawDeepEX2D.DrawTunnelInstanceFocusedWithResults(FigureGraphics, i, T, FigW, FigH, SECTION_TITLE_HEIGHT, 25, Pens.OrangeRed, MOD_DrawDeepEX2D.MyFontLarge, Brushes.Orange, Brushes.OrangeRed, DS.ProjectInfo, P3, JointResult, JointResult.RingIndex)
                                     ' The caption is drawn after the tunnel so it sits on top at
@@ -148,9 +149,11 @@ Partial Module Reports
                                     ' comes from the first staging set, Staging(0).
                                     FigureGraphics.DrawString("Joint Stresses for Ring Configuration " & JointResult.RingIndex + 1 & " stage: " & DS.Staging(0).S(i).Name, MOD_DrawDeepEX2D.MyFontLarge, Brushes.Black, 0, 0)
                                     B.addImage(0, Figure)
+                                    FigureGraphics.Dispose()
 
 
                                 Next
+                                FigurePen.Dispose()
 
                             End If
                         End If
@@ -218,7 +221,9 @@ Partial Module Reports
 
                 Dim RingIndexesForWhichResultsExist As New List(Of Integer)
                 For Each JointResult In T.JointResults
-                    RingIndexesForWhichResultsExist.Add(JointResult.RingIndex)
+                    If Not RingIndexesForWhichResultsExist.Contains(JointResult.RingIndex) Then
+                        RingIndexesForWhichResultsExist.Add(JointResult.RingIndex)
+                    End If
                 Next
 
                 'Report results for joints relevant to the ring template and corresponding rotation
@@ -235,10 +240,9 @@ Partial Module Reports
                     'remove ring index from list, do not report the same thing twice
                     If RingIndexesForWhichResultsExist.Contains(JointResult.RingIndex) Then
 
-                        ' Remove drops a single occurrence, and the list holds one entry per joint
-                        ' result with that ring index. The entry is consumed before the XML
-                        ' checks, so a result without MyXML or MyRow prints nothing, not even its
-                        ' headings.
+                        ' Remove drops the single entry the list holds for that ring index. The
+                        ' entry is consumed before the XML checks, so a result without MyXML or
+                        ' MyRow prints nothing, not even its headings.
                         RingIndexesForWhichResultsExist.Remove(JointResult.RingIndex)
 
                         'report for relevant rings only
