@@ -14,7 +14,7 @@ Partial Module Reports
                 Dim MyProjectFilename As String = ModMain.MyProjectFilename
                 ' Long paths are shortened to the first 5 characters, "..", and the last 60.
                 ' Example: a 100-character name becomes 67 characters.
-                If MyProjectFilename.Length > 60 Then MyProjectFilename = ModMain.MyProjectFilename.Substring(0, 5) + ".." & ModMain.MyProjectFilename.Substring(MyProjectFilename.Length - 60)
+                If MyProjectFilename.Length > 67 Then MyProjectFilename = ModMain.MyProjectFilename.Substring(0, 5) + ".." & ModMain.MyProjectFilename.Substring(MyProjectFilename.Length - 60)
 
                 If tempL.UseBasicTemplate = False Then
                     Dim s As DevExpress.XtraReports.UI.XRLabel = builder.addLine(SECTION_TITLE_LEFT, 600, ReportContent.getBlock("StageSketch", "title"), SECTION_TITLE_FONT)
@@ -215,12 +215,14 @@ Partial Module Reports
                     MOD_DrawDeepEX2D.ShowAxes = False
                     MOD_DrawDeepEX2D.ShowGrid = False
 
+                    Try
                     Call MOD_DrawDeepEX2D.DrawDeepEX2D.UpdateExcavationStages(P3, DS, g, w2, h2, DS.ProjectInfo, DS.GlobalXY, nst, xo, zo, MOD_DrawDeepEX2D.ShowInfoOnSideInReports, MOD_DrawDeepEX2D.ShowAssumptionsOnBottomReports, False, MOD_DrawDeepEX2D.DrawMyResults, dsIndex, MyLW, MyMW, MyHW, False, -1, -1)
                     Dim plist As New List(Of MOD_NewDrawingFunctions.DetectionPath)
                     Call MOD_DrawDeepEX2D.DrawDeepEX2D.DrawConnectedSiteMasterData(g, DS, nst, DS.GlobalXY, xo, zo, plist, MyS)
 
-                    ' Restores the display flags saved above. This runs only if both drawing calls
-                    ' return normally.
+                    Finally
+                    ' Restores the display flags saved above. This runs whether or not the drawing
+                    ' calls return normally.
                     MOD_DrawDeepEX2D.Show_XY = bShow_XY
                     MOD_DrawDeepEX2D.Show_MinMax = bShow_MinMax
                     MOD_DrawDeepEX2D.Show_Envelopes = bShow_Envelopes
@@ -247,6 +249,8 @@ Partial Module Reports
                     MOD_DrawDeepEX2D.Show_WallRatiosAsDiagrams = bShow_WallRatiosAsDiagrams
                     MOD_DrawDeepEX2D.ShowAxes = bShowAxes
                     MOD_DrawDeepEX2D.ShowGrid = bShowGrid
+                    g.Dispose()
+                    End Try
                     If tempL.SketchLayout = 2 Then
                         ' Layout 2 is drawn landscape and then turned 90 degrees counterclockwise
                         ' to fit the page. After this the bitmap's width and height are swapped,
@@ -502,6 +506,7 @@ Partial Module Reports
                 Dim lpicm As Drawing.Image = grA.GraphControl.GetImage
                 g.Clear(Drawing.Color.White)
                 g.DrawImage(lpicm, 0, 0)
+                lpicm.Dispose()
                 report.addImage(0, bm)
             Catch ex As Exception
 
@@ -509,6 +514,7 @@ Partial Module Reports
 
 
 
+            g.Dispose()
         End Sub
         ''' <summary>
         ''' Returns Nothing when no results exist or when no owner-type 0 result ranks as critical.
@@ -525,7 +531,11 @@ Partial Module Reports
             If L Is Nothing Then Return Nothing
             If L.Count = 0 Then Return Nothing
 
-            Dim A(,) As String = MOD_LineResults3d.LineResults3d.GenerateTableWithMaxResultsList(U, P3.GeneralInfo)
+            Dim C As New List(Of MOD_LineResults3d.LineResults3d)
+            For Each k In L
+                C.Add(U(k))
+            Next
+            Dim A(,) As String = MOD_LineResults3d.LineResults3d.GenerateTableWithMaxResultsList(C, P3.GeneralInfo)
             Return A
         End Function
 
