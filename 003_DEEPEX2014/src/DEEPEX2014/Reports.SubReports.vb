@@ -23,8 +23,8 @@ Partial Module Reports
 
         Public Shared Function InsertWaterLevelGraphs(ByVal IncludeAll As Boolean, ByRef MyS As MOD_InclinoViewer.Saite) As XtraReport
             Dim RG As XtraReportBuilder = New XtraReportBuilder()
-            ' The bitmap height of 870 holds both graph images stacked vertically.
-            Dim Mybit As New Bitmap(TemplateWidth, 870)
+            ' The bitmap height of 890 holds both graph images stacked vertically.
+            Dim Mybit As New Bitmap(TemplateWidth, 890)
             Dim MyG As Graphics = Graphics.FromImage(Mybit)
             Dim Mypea As New Printing.PrintPageEventArgs(MyG, New Rectangle(0, 0, TemplateWidth - 100, 350), New Rectangle(0, 0, TemplateWidth - 100, 350), Nothing)
             Dim totDepth As Integer
@@ -50,6 +50,7 @@ Partial Module Reports
                 MyG.Clear(Color.White)
                 ' totDepth starts at 0, so the first graph sits at the top.
                 MyG.DrawImage(Image:=myim1, x:=0, y:=totDepth)
+                myim1.Dispose()
                 ' The second graph starts 50 px above the bottom of the first one's control
                 ' height, so it overlaps that margin. With a first height of 500 and a start of 0,
                 ' the second graph is drawn at y = 450.
@@ -74,6 +75,7 @@ Partial Module Reports
                 myG2.GraphControl.GraphPane.Border.Color = Drawing.Color.White
                 Dim myim2 As Drawing.Image = myG2.GraphControl.GetImage()
                 MyG.DrawImage(Image:=myim2, x:=0, y:=totDepth)
+                myim2.Dispose()
                 totDepth = totDepth + myG2.Height
 
                 RG.addImage(0, Mybit)
@@ -84,6 +86,10 @@ Partial Module Reports
                 ' Any failure while building the graphs gives Nothing instead of a partial report,
                 ' so callers must check for Nothing.
                 Return Nothing
+            Finally
+                MyG.Dispose()
+                myG1.Dispose()
+                myG2.Dispose()
             End Try
 
         End Function
@@ -210,6 +216,7 @@ Partial Module Reports
                     Dim PicPath As String = MyS.MyFileDir & "\_TOPOTEMPLATES\"
 
                     TopoPointReportGenerator.GenerateInstanceReport(myG, Templ, trep, P2, MyDate1, MyDate2, OptAllDates, distUnits, PicPath, conv, distUnitsDec, MyS.TopoAlertLimitSets)
+                    myG.Dispose()
                     rg.addImage(0, myBit)
 
                     Return rg.getReport
@@ -353,6 +360,7 @@ CHECKSENSORS:
                     ' The map image has already been drawn into mybit, so the form can be disposed
                     ' without losing the picture that was added to the report.
                     FRMmap.Dispose()
+                    MyG.Dispose()
                 Else
                     Return Nothing
                 End If
