@@ -37,8 +37,8 @@ Partial Module Reports
 				rB.addLines(0, ReportContent.getBlock("StageGraphs", "text"), SECTION_TEXT_FONT)
 				' creo un report specifico per le pareti
 				For stage As Integer = 0 To myDS.GetNumberOfStages
-					' These counters are reset once per stage, not per template entry, so
-					' numGraphs keeps growing across the entries printed for the same stage.
+					' These counters are reset once per stage, and numGraphs is reset again
+					' for each template entry printed for the same stage.
 					numGraphs = 0
 					i = 0
 					j = 0
@@ -49,6 +49,7 @@ Partial Module Reports
 							' Only template entries marked for printing produce images, one set
 							' for each entry.
 							If frm_reports.defaultTemplate.stageGraphs(ra).print Then
+								numGraphs = 0
 								' costruisce il grafico
 								Dim b As FRM_Diagrams = New FRM_Diagrams(-1)
 								b.updateMainPanel(dsIndex)
@@ -130,7 +131,7 @@ Partial Module Reports
 								b.graph.checkBox1.Checked = True
 								b.ResumeLayout()
 								b.graph.Width = 620
-								b.graph.Height = 825
+								b.graph.Height = pg.Height
 								b.graph.GraphControl.Width = b.graph.Width
 								b.graph.GraphControl.Height = b.graph.Height
 								' Invalidate followed by Refresh and Update forces an immediate
@@ -151,6 +152,7 @@ Partial Module Reports
 								gr.FillRectangle(Brushes.White, 0, 0, 3, b.graph.GraphControl.Height)
 								gr.FillRectangle(Brushes.White, 0, b.graph.GraphControl.Height - 2, b.graph.GraphControl.Width, b.graph.GraphControl.Height)
 								gr.FillRectangle(Brushes.White, b.graph.GraphControl.Width - 2, 0, b.graph.GraphControl.Width, b.graph.GraphControl.Height)
+								gr.Dispose()
 
 								' The info box labels this first image as the left wall, with the
 								' stage name on a second line.
@@ -171,24 +173,25 @@ Partial Module Reports
 									' -1.
 									For wall As Integer = 1 To myDS.GetNumberOfWalls
 										' costruisce il grafico
+										b.Dispose()
 										b = New FRM_Diagrams(dsIndex)
 										b.updateMainPanel(dsIndex)
 										b.initialized = True
 										b.ShowMyMarks = True
 										If frm_reports.defaultTemplate.stageGraphs(ra).getGraph(8) Then
-											b.addGraphs(b.graph, lstr(2300), lstr(2352), 1, dsIndex, stage, 1)
+											b.addGraphs(b.graph, lstr(2300), lstr(2352), 1, dsIndex, stage, wall)
 										End If
 										If frm_reports.defaultTemplate.stageGraphs(ra).getGraph(4) Then
-											b.addGraphs(b.graph, lstr(2300), lstr(2305), 1, dsIndex, stage, 1)
+											b.addGraphs(b.graph, lstr(2300), lstr(2305), 1, dsIndex, stage, wall)
 										End If
 										If frm_reports.defaultTemplate.stageGraphs(ra).getGraph(9) Then
-											b.addGraphs(b.graph, lstr(2300), lstr(2353), 1, dsIndex, stage, 1)
+											b.addGraphs(b.graph, lstr(2300), lstr(2353), 1, dsIndex, stage, wall)
 										End If
 										If frm_reports.defaultTemplate.stageGraphs(ra).getGraph(5) Then
-											b.addGraphs(b.graph, lstr(2300), lstr(2306), 1, dsIndex, stage, 1)
+											b.addGraphs(b.graph, lstr(2300), lstr(2306), 1, dsIndex, stage, wall)
 										End If
 										If frm_reports.defaultTemplate.stageGraphs(ra).getGraph(6) Then
-											b.addGraphs(b.graph, lstr(2300), lstr(2320), 1, dsIndex, stage, 1)
+											b.addGraphs(b.graph, lstr(2300), lstr(2320), 1, dsIndex, stage, wall)
 										End If
 										If frm_reports.defaultTemplate.stageGraphs(ra).getGraph(7) Then
 											b.addGraphs(b.graph, lstr(2300), lstr(2314), 1, dsIndex, stage, wall)
@@ -213,7 +216,7 @@ Partial Module Reports
 										' crea le immagini
 										b.graph.checkBox1.Checked = True
 										b.graph.Width = 620
-										b.graph.Height = 825
+										b.graph.Height = pg.Height
 										b.graph.GraphControl.Width = b.graph.Width
 										b.graph.GraphControl.Height = b.graph.Height
 										b.Invalidate()
@@ -228,6 +231,7 @@ Partial Module Reports
 										gr.FillRectangle(Brushes.White, 0, 0, 3, b.graph.GraphControl.Height)
 										gr.FillRectangle(Brushes.White, 0, b.graph.GraphControl.Height - 2, b.graph.GraphControl.Width, b.graph.GraphControl.Height)
 										gr.FillRectangle(Brushes.White, b.graph.GraphControl.Width - 2, 0, b.graph.GraphControl.Width, b.graph.GraphControl.Height)
+										gr.Dispose()
 										' The same info box as the first image, but labelled with
 										' the wall number.
 										If useInfoRectInGraphs Then
@@ -238,6 +242,7 @@ Partial Module Reports
 										rB.addSpace(SECTION_TITLE_LEFT)
 									Next
 								End If
+								b.Dispose()
 							End If
 						Next
 					End If
