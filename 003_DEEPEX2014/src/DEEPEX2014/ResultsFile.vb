@@ -63,6 +63,8 @@ Partial Module MOD_ResultsFile
                 ReadFileLineAndResetN(e, nFILE, nC)
                 DummyS = GetTextToCharNew(e, nC, vbCr)
                 ReDim MyW.EL(Dummy)
+                ReDim MyW.MenvN(Dummy)
+                ReDim MyW.MenvP(Dummy)
                 ReDim MyW.MenvNglobal(Dummy)
                 ReDim MyW.MenvPglobal(Dummy)
                 ReDim MyW.VIenvN(Dummy)
