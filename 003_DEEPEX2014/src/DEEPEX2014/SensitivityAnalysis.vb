@@ -57,12 +57,15 @@ Public Class SensitivityAnalysis
     Public Function Copy()
         Dim Cpy As New SensitivityAnalysis(DS, dsindex)
         For i = 0 To Variables.Count - 1
+            Cpy.VariableComponents.Add(VariableComponents(i))
             Cpy.Variables.Add(Variables(i))
             Cpy.VarInit.Add(VarInit(i))
             Cpy.VarMax.Add(VarMax(i))
             Cpy.VarMin.Add(VarMin(i))
             ' The inner result lists are shared with the original, not duplicated.
-            Cpy.VarSensitivityResults.Add(VarSensitivityResults(i))
+            If i < VarSensitivityResults.Count Then
+                Cpy.VarSensitivityResults.Add(VarSensitivityResults(i))
+            End If
         Next
         Return Cpy
     End Function
