@@ -70,7 +70,7 @@ Partial Public Class SoilData
 
             M1 = M3
             n = TXT_nHammer.Text
-            If Nspt < 0 Then Throw New Exception
+            If n < 0 Then Throw New Exception
             iii = 3
 
             M1 = M4
@@ -152,7 +152,7 @@ Partial Public Class SoilData
         End Try
 
         Try
-            Bond = TXT_Bond.Text
+            If IsNumeric(TXT_Bond.Text) Then Bond = TXT_Bond.Text
 
             Dim ESTform As ESTform_TiebackBond
 
@@ -297,7 +297,7 @@ Partial Public Class SoilData
         End Try
 
         Try
-            Bond = TXT_Bond.Text
+            If IsNumeric(TXT_Bond.Text) Then Bond = TXT_Bond.Text
 
             Dim ESTform As ESTform_TiebackBond
 
@@ -450,6 +450,8 @@ Partial Public Class SoilData
             DR = TXT_DR.Text
             ' A DR of zero is rejected here, unlike PL, where zero passes.
             If DR <= 0 Then Throw New Exception
+            str = "E missing."
+            J = 2
             ELOAD = TXT_Eload.Text
 
             Dim ESTform As ESTform_EloadomDR
@@ -465,9 +467,11 @@ Partial Public Class SoilData
                 TXT_Eload.Text = MySoils(J).E
                 TXT_DR.Text = MySoils(J).DR
             End If
+            ESTform.Dispose()
         Catch ex As Exception
             MsgBox(str, , ErrMsgTitle)
             If J = 1 Then TXT_DR.Focus()
+            If J = 2 Then TXT_Eload.Focus()
         End Try
     End Sub
 
