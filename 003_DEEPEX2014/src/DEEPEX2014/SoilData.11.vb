@@ -252,14 +252,22 @@ Partial Class SoilData
       If RetVal = DialogResult.OK Then
         ' 189 is the legacy file number. It is closed first in case it was left open.
         Dim OPBUFF As Integer = 189
-        ' From here on, any error is skipped silently and no failure is reported.
-        On Error Resume Next
-        ' "~" is the field separator and must match the one used by SoilFromDatabase when loading.
-        Dim ss As String = SoilToDatabase(MySoils(ns), MyVersion, Project3D.GeneralInfo, "~")
-        FileClose(OPBUFF)
-        FileOpen(OPBUFF, dl.FileName, OpenMode.Output)
-        PrintLine(OPBUFF, ss)
-        FileClose(OPBUFF)
+        ' Any error while writing is reported to the user.
+        Try
+          ' "~" is the field separator and must match the one used by SoilFromDatabase when loading.
+          Dim ss As String = SoilToDatabase(MySoils(ns), MyVersion, Project3D.GeneralInfo, "~")
+          FileClose(OPBUFF)
+          FileOpen(OPBUFF, dl.FileName, OpenMode.Output)
+          PrintLine(OPBUFF, ss)
+          FileClose(OPBUFF)
+        Catch ex As Exception
+          FileClose(OPBUFF)
+          If LangNumber <> 1 Then
+            Call MsgBox("Soil could not be saved: " & ex.Message, , MyProgName & ":  Note")
+          Else
+            Call MsgBox("Terreno non salvato: " & ex.Message, , MyProgName & ":  Nota")
+          End If
+        End Try
       End If
     End Sub
 
