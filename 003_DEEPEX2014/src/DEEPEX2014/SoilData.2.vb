@@ -14,7 +14,8 @@ Partial Public Class SoilData
         Try
             ' Check to be sure new name isn't already used.
             For index = 0 To SoilList1.Items.Count - 1
-                If StrComp(str, Layername, CompareMethod.Text) = 0 Then
+                Layername = SoilList1.Items.Item(index).ToString
+                If StrComp(str, Layername, CompareMethod.Text) = 0 And index <> SoilSelect Then
                     Throw New System.Exception("This layer name already exists. Enter another layer name.")
                 End If
             Next index
@@ -284,7 +285,11 @@ Partial Public Class SoilData
         TXT_KpCV.Text = MySoils(SoilSelect).KpCV
         TXT_KpP.Text = MySoils(SoilSelect).KpP
         TXT_KoNC.Text = MySoils(SoilSelect).KoNC
-        TRC_Fr.Text = MySoils(SoilSelect).FR
+        Try
+            TRC_Fr.Value = CType(MySoils(SoilSelect).FR, Integer) 'Set Trackbar value.
+        Catch ex As Exception
+            'do nothing
+        End Try
     End Sub
 
 
