@@ -219,9 +219,9 @@ Partial Public Class SoilData
     End Sub
 
     ''' <summary>
-    ''' IsDrained and IsUndrained are always written as opposites. Only the Undrained button's
-    ''' Validated event updates them, so the Drained button relies on this handler to record the
-    ''' change.
+    ''' IsDrained and IsUndrained are always written as opposites. A click on either button
+    ''' records the change at once (CHK_Undrained_Clicked, CHK_IsDrained_CheckedClicked); this
+    ''' handler writes the same again when the Undrained button loses focus.
     ''' </summary>
     Private Sub CHK_U_Validated(sender As Object, e As EventArgs) Handles CHK_Undrained.Validated
         Dim S1 As Integer = SoilList1.SelectedIndex + 1
@@ -387,7 +387,7 @@ Partial Public Class SoilData
                     TXT_KpCV.Enabled = False
                     TXT_KaCV.Enabled = False
                     TXT_KaP.Enabled = False
-                    TXT_KpCV.Enabled = False
+                    TXT_KpP.Enabled = False
                     BTN_Est_KpP.Enabled = False
                     BTN_KaCV_Est.Enabled = False
 
@@ -401,7 +401,7 @@ Partial Public Class SoilData
 
 
                     TXT_KaP.Enabled = EnableSoilSpringParameters
-                    TXT_KpCV.Enabled = EnableSoilSpringParameters
+                    TXT_KpP.Enabled = EnableSoilSpringParameters
                     BTN_Est_KpP.Enabled = EnableSoilSpringParameters
                     BTN_KaCV_Est.Enabled = True
 
