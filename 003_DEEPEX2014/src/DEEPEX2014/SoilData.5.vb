@@ -35,7 +35,7 @@ Partial Public Class SoilData
 
         ' The image list is indexed only up to 2, so every model from index 2 up shares the third
         ' picture. For example, model 4 shows image 2.
-        Dim modelIndex = Math.Min(i, 2)
+        Dim modelIndex = Math.Min(Math.Max(i, 0), 2)
         PIC_SoilModel.Image = IMGL_SoilModels.Images.Item(modelIndex)
         ' The enabled states set inside these cases for GRB_Eload, GRB_Ereload and
         ' GRB_SubgradeModulus are overwritten right after the Select from the Use flags. Only the
