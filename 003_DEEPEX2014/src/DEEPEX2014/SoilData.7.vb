@@ -87,8 +87,8 @@ Partial Public Class SoilData
     Private Sub BTN_EST_EsandNSPT_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BTN_EST_EsandNSPT.Click
         Dim V, Nspt, E1 As Double
         Dim I As Integer
-        V = TXT_v.Text
         Try
+            V = TXT_v.Text
             ' Empty or non-numeric text throws on the conversion to Double, and the Catch reports
             ' it as a missing Nspt.
             Nspt = TXT_SPTave.Text
@@ -344,7 +344,7 @@ Partial Public Class SoilData
         Catch ex As Exception
             FRCV = Fr
         End Try
-        Recheck_SoilKlat(I, Fr, FRP, FRCV)
+        Recheck_SoilKlat(I, Fr, FRCV, FRP)
         ' FR, c and Su are stored to one decimal and E to whole units. The dry unit weight is set
         ' equal to the total unit weight, and Eu is set equal to E.
         MySoils(I).FR = Math.Round(Fr, 1)
@@ -363,8 +363,8 @@ Partial Public Class SoilData
     End Sub
 
     ''' <summary>
-    ''' The weight slider holds integers. Under unit system 2 it stores gt times 10 to keep one
-    ''' decimal, so gt 1.9 becomes 19.
+    ''' The weight slider holds integers. Under unit systems 2 and 5 it stores gt times 10 to keep
+    ''' one decimal, so gt 1.9 becomes 19, as TRC_Gt_Scroll reads it.
     ''' </summary>
     Private Sub Soil_ToTrackbars(ByRef MySL As Soil, ByRef MyU As Integer)
         TRC_Su.Value = MySL.Su
@@ -380,7 +380,7 @@ Partial Public Class SoilData
             Case 4
                 TRC_Gt.Value = MySL.gt
             Case 5
-                TRC_Gt.Value = MySL.gt
+                TRC_Gt.Value = MySL.gt * 10
         End Select
     End Sub
 
