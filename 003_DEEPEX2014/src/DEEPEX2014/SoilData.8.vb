@@ -416,6 +416,7 @@ Partial Public Class SoilData
                 TXT_OCR.Text = MySoils(CodeNumber).OCR
                 TXT_SVeff.Text = MySoils(CodeNumber).SVeff
             End If
+            Test.Dispose()
         Catch ex As Exception
             MsgBox(MessageText, , MainCaption)
             TabControl2.SelectTab(0)
@@ -545,6 +546,7 @@ Partial Public Class SoilData
                 TXT_ConeQtip.Text = MySoils(CodeNumber).qC
                 TXT_DR.Text = MySoils(CodeNumber).DR
             End If
+            Test.Dispose()
         Catch ex As Exception
             MsgBox(MessageText, , "Warning: Parameter Missing")
             TabControl2.SelectTab(0)
