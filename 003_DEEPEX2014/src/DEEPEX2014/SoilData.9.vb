@@ -150,7 +150,11 @@ Partial Public Class SoilData
             Try
                 frpeak = CDbl(TXT_FRcv.Text)
             Catch ex As Exception
-                frpeak = CDbl(TXTfr.Text)
+                Try
+                    frpeak = CDbl(TXTfr.Text)
+                Catch ex1 As Exception
+                    frpeak = 0
+                End Try
             End Try
             Try
                 kPCV = CDbl(TXT_KpCV.Text)
@@ -165,7 +169,11 @@ Partial Public Class SoilData
                 Try
                     frpeak = CDbl(TXT_FRpeak.Text)
                 Catch ex As Exception
-                    frpeak = CDbl(TXTfr.Text)
+                    Try
+                        frpeak = CDbl(TXTfr.Text)
+                    Catch ex1 As Exception
+                        frpeak = 0
+                    End Try
                 End Try
                 Try
                     kPCV = CDbl(TXT_KpP.Text)
@@ -398,7 +406,11 @@ Partial Public Class SoilData
             Try
                 frpeak = CDbl(TXT_FRcv.Text)
             Catch ex As Exception
-                frpeak = CDbl(TXTfr.Text)
+                Try
+                    frpeak = CDbl(TXTfr.Text)
+                Catch ex1 As Exception
+                    frpeak = 0
+                End Try
             End Try
             Try
                 kACV = CDbl(TXT_KaCV.Text)
@@ -411,7 +423,11 @@ Partial Public Class SoilData
                 Try
                     frpeak = CDbl(TXT_FRpeak.Text)
                 Catch ex As Exception
-                    frpeak = CDbl(TXTfr.Text)
+                    Try
+                        frpeak = CDbl(TXTfr.Text)
+                    Catch ex1 As Exception
+                        frpeak = 0
+                    End Try
                 End Try
                 Try
                     kACV = CDbl(TXT_KaP.Text)
