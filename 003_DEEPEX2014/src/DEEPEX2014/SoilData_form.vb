@@ -77,6 +77,8 @@ Partial Public Class SoilData
         TXT_Eu.Text = MySoils(n).Eu
         TXT_nHammer.Text = MySoils(n).nHammer
         CHK_UseParatieResistance.Checked = MySoils(n).UseParatieResistance
+        ' Cleared on purpose: the option's box is hidden (SoilData.11.Designer.vb) and the soil
+        ' text loader clears it as well (modSoils.3.vb).
         MySoils(n).UseParatieResistance = False
 
         ' An FRcv equal to FR is shown as "Omitted". The same rule applies to FRpeak.
@@ -91,14 +93,14 @@ Partial Public Class SoilData
             TXT_FRpeak.Text = MySoils(n).FRpeak
         End If
         TXT_OCR.Text = MySoils(n).OCR
-        ' This fails when the current section has no staging or water data. The label then keeps
-        ' its previous text.
+        ' This fails when the current section has no staging or water data. The label is then
+        ' cleared.
         Try
             ' Buoyant weight is gt minus the water weight of the first stage, e.g. 20 - 9.81 =
             ' 10.19.
             LAB_GammaB.Text = Math.Round(MySoils(n).gt - Project3D.DesignSections(nDesignSection).Staging(0).Water.g, 3)
         Catch ex As Exception
-
+            LAB_GammaB.Text = ""
         End Try
         WriteTextBox(MySoils(n).nSPT, TXT_SPTave, 0, True)
         WriteTextBox(MySoils(n).SVeff, TXT_SVeff, 0, False)
