@@ -13,11 +13,11 @@ Partial Module MOD_SteelBeamCalculator
     Partial Public Class SteelBeamCalculator
 
         ''' <summary>
-        ''' Round HSS use a square-root form. Every other type uses a linear E/Fy ratio.
+        ''' Round HSS use a linear E/Fy ratio. Every other type uses a square-root form.
         ''' </summary>
         Function AISC_360_22_Composite_LamdaR_Compression(ByRef MyS As SteelBeam, ByRef MyXML As MyXML_Result) As Double
             Select Case MyS.Type
-                Case Beam_Type.HSS_Round
+                Case Is <> Beam_Type.HSS_Round
                     AISC_360_22_Composite_LamdaR_Compression = 3 * Math.Sqrt(MyS.E / MyS.Fy)
                     ' The report shows the limit rounded to 3 places, but the unrounded value is
                     ' returned.
@@ -32,11 +32,11 @@ Partial Module MOD_SteelBeamCalculator
         End Function
 
         ''' <summary>
-        ''' LookAtWeb only changes the result for HSS_Round. Other types ignore it.
+        ''' LookAtWeb changes the result for every type except HSS_Round, which ignores it.
         ''' </summary>
         Function AISC_360_22_Composite_LamdaP_Bending(ByRef MyS As SteelBeam, LookAtWeb As Boolean, ByRef MyXML As MyXML_Result) As Double
             Select Case MyS.Type
-                Case Beam_Type.HSS_Round
+                Case Is <> Beam_Type.HSS_Round
                     If LookAtWeb Then
                         AISC_360_22_Composite_LamdaP_Bending = 3 * Math.Sqrt(MyS.E / MyS.Fy)
                         MyXML.Add_OneParameterMergeTwoParameterFractionWithExponent(GREEK_Lamda, "p.f", "3", "", "", "E", "", "f", "y", Math.Round(AISC_360_22_Composite_LamdaP_Bending, 3), " For web", "0.5")
@@ -55,7 +55,7 @@ Partial Module MOD_SteelBeamCalculator
 
             Select Case MyS.Type
 
-                Case Beam_Type.HSS_Round
+                Case Is <> Beam_Type.HSS_Round
                     If LookAtWeb Then
                         AISC_360_22_Composite_LamdaR_Bending = 5.7 * Math.Sqrt(MyS.E / MyS.Fy)
                         MyXML.Add_OneParameterMergeTwoParameterFractionWithExponent(GREEK_Lamda, "r.f", "5.7", "", "", "E", "", "f", "y", Math.Round(AISC_360_22_Composite_LamdaR_Bending, 3), " For web", "0.5")
@@ -134,9 +134,9 @@ Partial Module MOD_SteelBeamCalculator
                         H = 1
                         ' If the term under the square root goes negative, MyFe2 becomes NaN
                         ' rather than raising an error.
-                        MyFe2 = (PEz + PEt) / (2 * H) * (1 - Math.Sqrt(1 - (4 * PEz * PEt * H / ((PEy + PEt) ^ 2))))
+                        MyFe2 = (PEz + PEt) / (2 * H) * (1 - Math.Sqrt(1 - (4 * PEz * PEt * H / ((PEz + PEt) ^ 2))))
                         'AISC Specification for structural Steel Buildings equation E4-3 pag 114, and pag 297 of AISC Design Guide 9 - For Compression Members
-                        slString = "Fe2= (Fey + Fez) / 2Hflex * (1 - Sqrt(1 - 4 * Fey * Fez * Hflex / (Fex + Fez) ^ 2))" & Math.Round(MyFe2, 2) & " ksi, Eq. E4-3"
+                        slString = "Fe2= (Fey + Fez) / 2Hflex * (1 - Sqrt(1 - 4 * Fey * Fez * Hflex / (Fey + Fez) ^ 2))" & Math.Round(MyFe2, 2) & " ksi, Eq. E4-3"
                         MyXML.MyRow.Add("<row><c><x v='" & slString & "'/></c></row>")
 
                 End Select
