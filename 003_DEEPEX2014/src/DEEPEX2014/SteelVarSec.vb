@@ -92,13 +92,13 @@ Friend Class SteelVarSec
             If Me.HasConcrete = False Then D2 = 0
             output = (Math.PI * D ^ 2) / 4 - (Math.PI * (D - TP * 2) ^ 2) / 4
             ' When the grout is at least as wide as the steel, the concrete area is the grout disc
-            ' minus the steel ring, scaled by steel E over concrete E and added. Narrower positive
+            ' minus the steel ring, scaled by concrete E over steel E and added. Narrower positive
             ' grout sits inside the pipe, so its whole disc is scaled and added. Zero or negative
             ' grout adds nothing.
             If D2 >= D Then
-                output = output + (steelbeam.E / Project3D.Concrete(ConcreteId).E) * ((Math.PI * D2 ^ 2) / 4 - output)
+                output = output + (Project3D.Concrete(ConcreteId).E / steelbeam.E) * ((Math.PI * D2 ^ 2) / 4 - output)
             ElseIf D2 < D And D2 > 0 Then
-                output = output + (steelbeam.E / Project3D.Concrete(ConcreteId).E) * ((Math.PI * D2 ^ 2) / 4)
+                output = output + (Project3D.Concrete(ConcreteId).E / steelbeam.E) * ((Math.PI * D2 ^ 2) / 4)
             End If
         Else
             output = steelbeam.A
@@ -106,9 +106,9 @@ Friend Class SteelVarSec
                 ' Same rule as the tapered branch but with steelbeam.A as the steel area. Without
                 ' grout the result is steelbeam.A alone.
                 If Me.D >= steelbeam.D Then
-                    output = output + (steelbeam.E / Project3D.Concrete(ConcreteId).E) * ((Math.PI * Me.D ^ 2) / 4 - output)
+                    output = output + (Project3D.Concrete(ConcreteId).E / steelbeam.E) * ((Math.PI * Me.D ^ 2) / 4 - output)
                 ElseIf Me.D < steelbeam.D And Me.D > 0 Then
-                    output = output + (steelbeam.E / Project3D.Concrete(ConcreteId).E) * ((Math.PI * Me.D ^ 2) / 4)
+                    output = output + (Project3D.Concrete(ConcreteId).E / steelbeam.E) * ((Math.PI * Me.D ^ 2) / 4)
                 End If
             End If
         End If
@@ -125,6 +125,7 @@ Friend Class SteelVarSec
 
             Dim D2 As Single
             D2 = percentage * (-Project3D.NonHelicalSections(previousSectionId).D + Me.D) + Project3D.NonHelicalSections(previousSectionId).D
+            If Me.HasConcrete = False Then D2 = 0
             output = (Math.PI * D ^ 2) / 4 - (Math.PI * (D - TP * 2) ^ 2) / 4
             ' Plugged means the tip counts as the closed disc πD²/4 instead of the ring.
             If Isplugged = True Then
@@ -235,9 +236,9 @@ Friend Class SteelVarSec
                 Project3D.NonHelicalSections(previousSectionId).getSteelSection.D
 
             ' The tapered width is whichever is larger of the interpolated steel D and this
-            ' section's grout diameter Me.D.
+            ' section's grout diameter Me.D, when grouted.
             Return Math.Max(D,
-                            Me.D)
+                            If(HasConcrete, Me.D, 0))
         Else
 
             Dim SteelD As Single
@@ -354,12 +355,13 @@ Friend Class SteelVarSec
             Dim output As Single
             output = 0
             Dim D, TP As Single
-            ' This taper reads the previous section's getD and getTp rather than its
-            ' getSteelSection. It then applies the same plugged and grout rules as getAbearing.
-            D = percentage * (steelbeam.D - Project3D.NonHelicalSections(previousSectionId).getD()) + Project3D.NonHelicalSections(previousSectionId).getD
+            ' This taper reads the previous section's steel D from getSteelSection and its
+            ' getTp. It then applies the same plugged and grout rules as getAbearing.
+            D = percentage * (steelbeam.D - Project3D.NonHelicalSections(previousSectionId).getSteelSection().D) + Project3D.NonHelicalSections(previousSectionId).getSteelSection.D
             TP = percentage * (-Project3D.NonHelicalSections(previousSectionId).getTp + steelbeam.tP) + Project3D.NonHelicalSections(previousSectionId).getTp
             Dim D2 As Single
             D2 = percentage * (-Project3D.NonHelicalSections(previousSectionId).D + Me.D) + Project3D.NonHelicalSections(previousSectionId).D
+            If Me.HasConcrete = False Then D2 = 0
 
             output = (Math.PI * D ^ 2) / 4 - (Math.PI * (D - TP * 2) ^ 2) / 4
             If isplugged = True Then
@@ -387,6 +389,7 @@ Friend Class SteelVarSec
         SV.SectionType = Me.SectionType
         SV.D = Me.D
         SV.ConcreteId = Me.ConcreteId
+        SV.HasConcrete = Me.HasConcrete
         SV.steelbeam = Me.steelbeam
         ' The constructor built the concrete section from defaults, so it is rebuilt after the
         ' fields are copied.
@@ -705,7 +708,7 @@ Friend Class SteelVarSec
 
         End If
         output(2, 0) = "Section Grouting"
-        If Me.D > 0 Then
+        If Me.HasConcrete And Me.D > 0 Then
             output(2, 1) = "Dgrout=" + CStr(Me.D) + oUnitD
         Else
             output(2, 1) = "No grouting"
@@ -754,10 +757,10 @@ Friend Class SteelVarSec
     End Sub
     Public Function getMass()
         Dim output As Double
-        ' Weight of the grout disc plus the steel area, divided by water unit weight times ConvG.
+        ' Weight of the grout disc, when grouted, plus the steel area, divided by water unit weight times ConvG.
         ' Example: D=0.5, concrete g=24, steel A=0.01, steel g=78.5, water g=10 and ConvG=1 give
         ' (4.712+0.785)/10 ≈ 0.55.
-        output = (Math.PI * (Me.D ^ 2) / 4) * Project3D.Concrete(ConcreteId).g
+        If HasConcrete Then output = (Math.PI * (Me.D ^ 2) / 4) * Project3D.Concrete(ConcreteId).g
         output = output + Project3D.Steel(0).g * steelbeam.A
         Return output / (Project3D.DesignSections(0).Water(0).g * Project3D.DesignSections(0).ProjectInfo.ConvG)
     End Function
