@@ -30,6 +30,7 @@ Public Class StiffClayReeseNW
         Dim z As Single = zz - zo
         Dim zi = Me.zi - zo
         z = z + zgeor
+        zi = zi + zgeor
         Dim AlphaTheta As Double = 1
         If theta <> 0 Then
             ' The angle factor is quadratic in the angle and clamped to 0.5–1.8. For example, an
@@ -38,8 +39,9 @@ Public Class StiffClayReeseNW
             AlphaTheta = Math.Max(0.5, AlphaTheta)
             AlphaTheta = Math.Min(1.8, AlphaTheta)
         End If
-        ' Resistance is the smaller of the deep-flow limit 9·Cu·D and the wedge expression.
-        Return Math.Min(9 * Cu * D, Cu * D * (3 + gb * -z / Cu - z * j / D))
+        ' Resistance is the angle factor times the smaller of the deep-flow limit 9·Cu·D and the
+        ' wedge expression.
+        Return AlphaTheta * Math.Min(9 * Cu * D, Cu * D * (3 + gb * (-z + zi) / Cu + stressZ / Cu - z * j / D))
 
     End Function
 
