@@ -28,13 +28,12 @@ Partial Module ModBorings
         Private Sub Split_Line(ByRef X As Double, ByRef nL As Integer)
             'inserisci punto y su X in cella successiva a nl 
             Dim i, n, j As Integer
-            ' The slot for the new point is taken from the caller's nL before the search below
-            ' overwrites it.
-            j = nL + 1
             n = PT.GetUpperBound(0)
             For i = 0 To n - 1
                 If X > PT(i).X And X < PT(i + 1).X Then
                     nL = i
+                    ' The new point takes the slot after the left vertex of the segment.
+                    j = nL + 1
                     GoTo there
                 End If
             Next
@@ -433,10 +432,10 @@ there:
 
                     str(myRockRows + 2, ir) = Ctxt
                 Next
-                ' The springs block sets the start column to 9 for the groups that follow.
-                Plaxis = 9
-                myRockRows = 9
-                myDeSp = 9
+                ' The springs block moves the start column past its three columns for the groups that follow.
+                Plaxis = myDeSp + 3
+                myRockRows = myDeSp + 3
+                myDeSp = myRockRows
             End If
             If DS.UseFE Then
                 ir = 0
@@ -461,10 +460,10 @@ there:
 
                     str(myRockRows, ir) = Ctxt
                 Next
-                ' The FE block sets the start column to 7 for the nails group.
-                Plaxis = 7
-                myRockRows = 7
-                myDeSp = 7
+                ' The FE block moves the start column past its column for the nails group.
+                Plaxis = myDeSp + 1
+                myRockRows = myDeSp + 1
+                myDeSp = myRockRows
             End If
             If UseNails Then
                 ir = 0
@@ -487,6 +486,10 @@ there:
                 Next
             End If
             DrawTableGR(g, True, 0, 0, 1, MyXo, MyZo, str, False, "Soil properties", MyFont.SizeInPoints, 300, MyFont, MyFont2, True, myBr, MyFcolor, DS.CustomSoilLineTablePosition)
+            MyFont2.Dispose()
+            For Each b As Brush In myBr
+                b.Dispose()
+            Next
 
 
         End Sub
@@ -515,6 +518,8 @@ there:
                 Next i
             Catch ex As Exception
             End Try
+            myBr.Dispose()
+            myBr1.Dispose()
         End Sub
 
         ''' <summary>
@@ -528,10 +533,10 @@ there:
             Const StageIndex As Integer = 1
 
 
+            X2ndWall = DS.Staging(StageIndex).S(0).SurfaceR(DS.Staging(StageIndex).S(0).SurfaceR.GetUpperBound(0)).X
             If Not DS.UseCustomLineMode Then GoTo there1
             If DS.LayerLines Is Nothing Then GoTo there1
             ''layers
-            X2ndWall = DS.Staging(StageIndex).S(0).SurfaceR(DS.Staging(StageIndex).S(0).SurfaceR.GetUpperBound(0)).X
 
             For i = 0 To DS.LayerLines.Count - 1
                 If DS.LayerLines(i).PT IsNot Nothing Then
@@ -610,10 +615,11 @@ there1:
             ' Errors, such as a missing boring, are skipped and the next statement runs.
             On Error Resume Next
             'resetta anche boring di default 
-            If P3.Borings(DS.BoringIndex) Is Nothing Or P3.Borings(DS.BoringIndex).MyLayers.Count = 0 Then bREbuild = True
+            If P3.Borings(DS.BoringIndex) Is Nothing OrElse P3.Borings(DS.BoringIndex).MyLayers.Count = 0 Then bREbuild = True
 
 
-            ' bREbuild starts True, so the default boring is always reset here.
+            ' bREbuild starts True, so the default boring is always reset here, as the note above
+            ' says; the loop below resets the other borings only when they have no layers.
             If bREbuild Then
                 i = DS.BoringIndex
                 If P3.Borings(DS.BoringIndex) Is Nothing Then P3.Borings(DS.BoringIndex) = New Boring(False, False)
