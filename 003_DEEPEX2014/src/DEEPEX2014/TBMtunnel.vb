@@ -49,11 +49,11 @@ Friend Class TBMtunnel
         Me.activityTBM = activityTBM
         Me.activityLin = activityLin
         Me.activitySoilopening = activitySoilopening
-        soilloss = soilloss
+        Me.soilloss = soiloss
         Me.soilpercAct = soilpercAct
         Me.intPressure = intPressure
 
-        RigidInterface = True
+        RigidInterface = isRigidInterface
         percentageinterface = interfacePercentage
     End Sub
 
@@ -154,7 +154,7 @@ Friend Class TBMtunnel
             ' start on every second node and neighbours share their end node.
             For j = 0 To Me.ContactOut.Count - 1 - 2 Step 2 'non faccio 2 o 3 contact per lo stesso poi cosi colleziono za roba
 
-                Dim soilindex, bulk As Integer
+                Dim soilindex As Integer, bulk As Double
                 Dim E, V, G, coh, phi As Double
 
                 'now i have to find the index of the soil
@@ -180,8 +180,7 @@ Friend Class TBMtunnel
                 End If
 
                 bulk = 1
-                ' bulk is an Integer, so rEur is rounded to a whole number before it scales the
-                ' stiffness.
+                ' bulk takes rEur as given before it scales the stiffness.
                 If mysoils(soilindex).Model = 1 And DS.FE_HardeningSoil_Solution = 0 Then
                     bulk = mysoils(soilindex).rEur
                 End If
@@ -215,6 +214,8 @@ Friend Class TBMtunnel
 
                 TBMcontactelements.Add(New FEContactElement(eleid, ContactOut(j).id, TBMNodes(j).id, ContactOut(j + 1).id, TBMNodes(j + 1).id, ContactOut(j + 2).id, TBMNodes(j + 2).id, G, Ktemp, phi, coef, coh))
                 eleid = eleid + 1
+                liningcontactelements.Add(New FEContactElement(eleid, ContactOut(j).id, liningNodes(j).id, ContactOut(j + 1).id, liningNodes(j + 1).id, ContactOut(j + 2).id, liningNodes(j + 2).id, G, Ktemp, phi, coef, coh))
+                eleid = eleid + 1
             Next
         End If
 
@@ -231,6 +232,9 @@ Friend Class TBMtunnel
         If Me.RigidInterface = False Then
             For i = 0 To TBMcontactelements.Count - 1
                 TBMcontactelements(i).record(outputFile)
+            Next
+            For i = 0 To liningcontactelements.Count - 1
+                liningcontactelements(i).record(outputFile)
             Next
         End If
     End Sub
@@ -334,7 +338,7 @@ Friend Class TBMtunnel
                 Next
             Else
                 Dim typic As Integer = 0
-                For i = 0 To TBMcontactelements.Count - 3 'non faccio 2 o 3 contact per lo stesso poi cosi colleziono za roba
+                For i = 0 To ContactOut.Count - 3 'non faccio 2 o 3 contact per lo stesso poi cosi colleziono za roba
                     If ContactOut(i + 1).active = False Then
                         TBMcontactelements(typic).deactivate(outputfile)
                     End If
@@ -383,7 +387,7 @@ Friend Class TBMtunnel
                 Next
             Else
                 Dim typic As Integer = 0
-                For i = 0 To liningcontactelements.Count - 3 'non faccio 2 o 3 contact per lo stesso poi cosi colleziono za roba
+                For i = 0 To ContactOut.Count - 3 'non faccio 2 o 3 contact per lo stesso poi cosi colleziono za roba
                     If ContactOut(i + 1).active = False Then
                         liningcontactelements(typic).deactivate(outputfile)
                     End If
@@ -461,7 +465,7 @@ Friend Class TBMtunnel
                 ' ContactOut keeps the soil-side id, taken as index + 1, so node ids are assumed
                 ' to be one-based positions in Nodes.
                 ContactOut.Add(New FENode(i + 1, Nodes(i).x, Nodes(i).y, 2))
-                OldToNewMap(i + 1) = id 'gli aggiungo l1'offset per quello che segue dopo
+                OldToNewMap(i + 1) = id - 1 'id del nodo interno creato sopra
                 id = id + 1
             End If
 
