@@ -150,6 +150,8 @@ Friend Class TimberCirSec
         clone.SectionType = SectionType
         clone.D = D
         clone.TimberId = TimberId
+        clone.Aeq = Aeq
+        clone.Ieq = Ieq
         ' The clone builds its own linked concrete section, so changes to it do not reach the
         ' original's.
         clone.ParametrizationConcreteSection()
