@@ -438,8 +438,7 @@ Partial Class TrenchForm
         '
         'HelpProvider1
         '
-        Me.HelpProvider1.HelpNamespace = "C:\Documents and Settings\jsmith\My Documents\Visual Studio Projects\Trench 1" & _
-            ".0\TRENCH 1.0 Help\Trench1.0-Help.chm"
+        Me.HelpProvider1.HelpNamespace = ParentDirectory + "Doc\ENG\Help\Trench1.0-Help.chm"
         '
         'TXT_Cred
         '
