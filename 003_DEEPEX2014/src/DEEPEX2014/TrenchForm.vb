@@ -247,7 +247,7 @@ Public Class TrenchForm
     End Sub
     Private Sub TXT_W_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TXT_W.Validated
         ErrorProvider1.SetError(sender, "")
-        Dim i As Integer = LST.SelectedIndex
+        Dim i As Integer = Math.Max(LST.SelectedIndex, 0)
         Dim myW As Double = CDbl(sender.Text)
 
         MySLcomb(i).W = myW
@@ -258,10 +258,12 @@ Public Class TrenchForm
 
         Dim WIa As Double = 1
         Dim WIb As Double = 5
+        Dim WIc As Double = 2.5
 
         If Project3D.GeneralInfo.UnitSystem >= 2 Then
             WIa = 0.3
             WIb = 1.5
+            WIc = 0.75
         End If
 
 
@@ -275,10 +277,10 @@ Public Class TrenchForm
             ' range test is numeric.
             If MyText < WIa Or MyText > WIb Then
                 Dim mymsgstr As String = "WARNING: Typical panel widths between " + CStr(WIa) + " and " + CStr(WIb) + " " + Project3D.GeneralInfo.UnitL + ". "
-                mymsgstr += vbCrLf + "Do you want to use panel width of 2.5 ft?"
+                mymsgstr += vbCrLf + "Do you want to use panel width of " + CStr(WIc) + " " + Project3D.GeneralInfo.UnitL + "?"
                 Dim mysaving As Integer = MsgBox(mymsgstr, MsgBoxStyle.YesNo)
                 If mysaving = vbYes Then
-                    sender.Text = 2.5
+                    sender.Text = WIc
                 End If
             End If
         Catch ex As Exception
@@ -522,7 +524,7 @@ Public Class TrenchForm
     End Sub
     Private Sub TXT_Aminus_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TXTaMinus.Validated
         ErrorProvider1.SetError(sender, "")
-        Dim i As Integer = LST.SelectedIndex
+        Dim i As Integer = Math.Max(LST.SelectedIndex, 0)
         Dim myA As Double = CDbl(sender.Text)
         MySLcomb(i).StartAminus = myA
     End Sub
@@ -558,7 +560,7 @@ Public Class TrenchForm
     End Sub
     Private Sub TXT_Aplus_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles TXTaplus.Validated
         ErrorProvider1.SetError(sender, "")
-        Dim i As Integer = LST.SelectedIndex
+        Dim i As Integer = Math.Max(LST.SelectedIndex, 0)
         Dim myA As Double = CDbl(sender.Text)
         MySLcomb(i).StartAplus = myA
     End Sub
@@ -605,7 +607,7 @@ Public Class TrenchForm
 
         ' The prompt depends only on case 0's calculated flag; answering No closes the dialog with
         ' SLcomb unchanged.
-        If NewAnalysesAdded = False And MySLcomb(0).SLcombIsCalculated = True Then
+        If NewAnalysesAdded = False AndAlso MySLcomb IsNot Nothing AndAlso MySLcomb(0).SLcombIsCalculated = True Then
             MyMsgStr = "This will reset the calculated combinations." + vbCrLf
             MyMsgStr += "Do you want to proceed?"
             If MsgBox(MyMsgStr, MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
@@ -772,6 +774,7 @@ Public Class TrenchForm
 
         ' List item position mirrors the array index, so "Case j" sits at index j.
         LST.Items.Add("Case " + CStr(j))
+        LST.SelectedIndex = j
 
 
         UpdateFromSLCOMB(MySLcomb(j))
