@@ -123,10 +123,9 @@ Public Module MOD_TunnelGasket
                     Case "website" : Me.webSite = nodeL.InnerText
                     Case "describe" : Me.describe = nodeL.InnerText
                     Case "TAG" : Me.TAG = nodeL.InnerText
-                    ' Text becomes a number through the current culture, the same way it was
-                    ' written. A file therefore reads back correctly only under the same decimal
-                    ' separator.
-                    Case "WidthMM" : Me.WidthMM = nodeL.InnerText
+                    ' Text is written through the current culture, so either decimal separator
+                    ' may appear. It is read with a dot separator after mapping a comma to a dot.
+                    Case "WidthMM" : Me.WidthMM = Double.Parse(nodeL.InnerText.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture)
                     ' ReadXMLlist replaces the field with a fresh list, so reading overwrites any
                     ' diagrams already present instead of appending.
                     Case "GapDiagrams" : TunnelGasketGapDiagram.ReadXMLlist(nodeL.ChildNodes, Me.GapDiagrams)
@@ -387,7 +386,7 @@ Public Module MOD_TunnelGasket
         Public Sub ReadXML(ByRef wn As Xml.XmlNodeList)
             For Each nodeL As Xml.XmlNode In wn
                 Select Case nodeL.LocalName
-                    Case "OffsetMM" : Me.OffsetMM = nodeL.InnerText
+                    Case "OffsetMM" : Me.OffsetMM = Double.Parse(nodeL.InnerText.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture)
                     Case "PT" : ReadDpointListFromXML(nodeL, Me.PT)
                 End Select
             Next
