@@ -317,10 +317,12 @@ Partial Public Class Tunnel_Wizard
             Dim Theta As Double = getThetaOverall(x, z, w, rBoltRadius, rBoltRadius, h)
             ' Arc-length spacing for Nrb bolts spread over 2*Theta; it is divided by rBoltRadius
             ' below to get an angle step.
-            Dim deltaTheta As Double = (2 * Theta * rBoltRadius) / (TXT_SEM_Nrb.Text - 1)
+            Dim deltaTheta As Double = (2 * Theta * rBoltRadius) / Math.Max(TXT_SEM_Nrb.Text - 1, 1.0)
             Dim p0 As Double
             h = rBoltRadius - db
             p0 = getPhiAtPoint(x, h, rBoltRadius)
+            ' A single bolt has no spacing; it goes to the middle of the span, the crown.
+            If TXT_SEM_Nrb.Text = 1 Then p0 += Theta
 
             For i As Integer = 0 To TXT_SEM_Nrb.Text - 1
                 Dim xc As Double
