@@ -63,7 +63,7 @@ Partial Public Class Tunnel_Wizard
             If yo > (H / 2 - CDbl(TXT_SEM_Seq_d_h1.Text)) + tunnel.z Then
                 'top drift
                 b.SetActive(0, Ss + 1, False)
-                b.SetActive(Ss + 1, DSref.Nstages, True)
+                b.SetActive(Ss + 2, DSref.Nstages, True)
             ElseIf yo > (H / 2 - CDbl(TXT_SEM_Seq_d_h2.Text)) + tunnel.z Then
                 'inter drift
                 b.SetActive(0, Ss + 3, False)
@@ -323,10 +323,20 @@ Partial Public Class Tunnel_Wizard
         Dim scale As Double = SEM_getScale(pb)
         PCB_SEM_section = pb
         pb = PCB_SEM_section
-        drawSEMSection(pb, PCB_SEM_section.CreateGraphics, scale)
+        Dim gSection As Graphics = PCB_SEM_section.CreateGraphics
+        Try
+            drawSEMSection(pb, gSection, scale)
+        Finally
+            gSection.Dispose()
+        End Try
         PCB_SEM_section = pb
         pb = PCB_SEM_side
-        drawSEMSide(pb, PCB_SEM_side.CreateGraphics, scale)
+        Dim gSide As Graphics = PCB_SEM_side.CreateGraphics
+        Try
+            drawSEMSide(pb, gSide, scale)
+        Finally
+            gSide.Dispose()
+        End Try
         PCB_SEM_side = pb
     End Sub
 
@@ -366,6 +376,7 @@ Partial Public Class Tunnel_Wizard
 
 
         gra.RenderInPicture(graphics)
+        blackPen.Dispose()
     End Sub
     Public Sub drawSEMSide(ByRef illustration As PictureBox, ByRef graphics As Graphics, ByRef scale As Double)
         Dim blackPen As New Pen(Brushes.Black, 0.1)
@@ -388,6 +399,7 @@ Partial Public Class Tunnel_Wizard
 
 
         gra.RenderInPicture(graphics)
+        blackPen.Dispose()
     End Sub
 End Class
 End Namespace
