@@ -63,7 +63,7 @@ Partial Public Class Tunnel_Wizard
             graphicssketch.drawVertDim(0, -h0 / 2, 0, Hi - h0 / 2, txt, -30 / scale, scale)
         End If
         txt = "Wb=" & Math.Round(Wb, GeneralInfo.RoundDX) & GeneralInfo.UnitL
-        graphicssketch.drawHorDim(-Wb / 2, Hb - h0 / 2, Wb / 2, Hb - h0 / 2, txt, 0, scale)
+        graphicssketch.drawHorDim(-Wb / 2, h0 / 2 - H, Wb / 2, h0 / 2 - H, txt, 0, scale)
         'Sequential excavation steps:
         If CBX_SEM_SH_ExcSteps.SelectedIndex = 1 Then
             Dim B As New Pen(Brushes.Black, 0.1)
@@ -125,6 +125,8 @@ Partial Public Class Tunnel_Wizard
             Dim NFI As Double = 2 * RNAB * skinradius / (TXT_SEM_Nrb.Text - 1)
             Dim rM As Double = skinradius - hrb
             Dim Xx As Double = getPhiAtPoint(rr1, rM, skinradius)
+            ' A single bolt goes to the crown, as in addAllRockbolts.
+            If TXT_SEM_Nrb.Text = 1 Then Xx += RNAB
             For n As Integer = 0 To TXT_SEM_Nrb.Text - 1
                 Dim xN1 As Double
                 Dim Yn1 As Double
@@ -166,10 +168,12 @@ Partial Public Class Tunnel_Wizard
                     ' right wall; negating x mirrors it to the left wall.
                     Dim x1 As Double = x + dyrb
                     Dim y1 As Double = y - dxrb
-                    graphicssketch.drawline(New Pen(Brushes.Black, 0.3), x, x1, y, y1, scale, scale)
-                    x = -x
-                    x1 = -x1
-                    graphicssketch.drawline(New Pen(Brushes.Black, 0.3), x, x1, y, y1, scale, scale)
+                    Using rbPen As New Pen(Brushes.Black, 0.3)
+                        graphicssketch.drawline(rbPen, x, x1, y, y1, scale, scale)
+                        x = -x
+                        x1 = -x1
+                        graphicssketch.drawline(rbPen, x, x1, y, y1, scale, scale)
+                    End Using
                 Next i
                 ' Carries the unused part of the last wall gap onto the crown so spacing stays DL1
                 ' across the joint, e.g. bolted wall length 1 and DL1=2 give DL21=1, so the first
@@ -177,6 +181,7 @@ Partial Public Class Tunnel_Wizard
                 DL21 = DL1 - (LL1 * (1 - ar1) - Math.Floor((1 - ar1) * LL1 / DL1) * DL1)
             Else    'for segmental invert
                 Dim LL1 As Double = skinradius * getThetaOverall(Wb / 2, skinradius - H, 0, skinradius, skinradius, 0)
+                DL1 = LL1 / Math.Max(TXT_SEM_Nrb.Text - 1, 1.0) * 2
             End If
             Dim thtb1 As Double = getPhiAtPoint(Wb / 2, skinradius - H, skinradius) + DL21 / skinradius
             For i As Integer = 0 To Math.Floor((Beta - DL21) / DL1)
