@@ -141,6 +141,7 @@ Public Class UCONTROL_TopoReport
 
     Private Sub BTN_REG_Click(sender As System.Object, e As System.EventArgs) Handles BTN_REG.Click
         If MyS Is Nothing Then Exit Sub
+        If MyS.TopoMonitoringGroups Is Nothing Then Exit Sub
         ' Styles are regenerated for every group, but only the selected group is redrawn.
         For Each TMng As TopoMonitoring In MyS.TopoMonitoringGroups
             TopoPointReportGenerator.SetTopoStylesRandom(TMng)
