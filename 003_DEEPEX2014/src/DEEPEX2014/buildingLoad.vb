@@ -116,6 +116,7 @@ Namespace DEEPEX2014
 
 				For i As Integer = 0 To build.Foot.GetUpperBound(0)
 					For j As Integer = 0 To build.Foot.GetUpperBound(1)
+						If build.Foot(i, j).y <= ymax And build.Foot(i, j).y >= ymin Then
 						Dim xi As Object = build.Foot(i, j).x - build.Foot(i, j).Bx / 2
 						Dim xf As Object = build.Foot(i, j).x + build.Foot(i, j).Bx / 2
 
@@ -125,6 +126,7 @@ Namespace DEEPEX2014
 						' give w=0.1, so P=100 with LF=1.5 writes 15.
 						Dim w As Double = 1.0 / build.Foot(i, j).Bx / build.Foot(i, j).By * (build.Foot(i, j).By / (ymax - ymin))
 						Me.activateLoadFooting(factor, trianglelist, outputFile, stg, xi, xf, zi, zi, build.Foot(i, j).P(stg) * Me.MyLF(stg) * w)
+						End If
 					Next j
 				Next i
 			Else
@@ -136,8 +138,8 @@ Namespace DEEPEX2014
 				xf = Array_FindMax(build.BaseArea.X)
 
 				zi = build.BaseArea.Z(0)
-				' The slab load uses qZ as given and always sits at level Z(0).
-				Me.activateLoadFooting(factor, trianglelist, outputFile, stg, xi, xf, zi, zi, build.BaseArea.qZ(stg))
+				' The slab load uses qZ times the stage load factor and always sits at level Z(0).
+				Me.activateLoadFooting(factor, trianglelist, outputFile, stg, xi, xf, zi, zi, build.BaseArea.qZ(stg) * Me.MyLF(stg))
 			End If
 		End Sub
 		Sub activateLoadFooting(factor, ByRef trianglelist, outputFile, stg, xi, xf, yi, yf, qz)
