@@ -98,9 +98,11 @@ Public Class classPolygonSlice
             ' Slice 0 is skipped. The last slice is outlined in crimson, the others in green.
             For i As Integer = 1 To Me.slicedPolygons.Count - 1
                 If i = (Me.slicedPolygons.Count - 1) Then
-                    Call sDrawPolygonOutLine(Me.slicedPolygons(i), _
-                                             New Pen(Color.Crimson, 0), _
-                                             surf, Xo, Yo, SCL, MyG, GRPD)
+                    Using penLast As New Pen(Color.Crimson, 0)
+                        Call sDrawPolygonOutLine(Me.slicedPolygons(i), _
+                                                 penLast, _
+                                                 surf, Xo, Yo, SCL, MyG, GRPD)
+                    End Using
                 Else
                     Call sDrawPolygonOutLine(Me.slicedPolygons(i), _
                                                penSliced, _
@@ -113,11 +115,12 @@ Public Class classPolygonSlice
 
                 'write id number of centroid
 
-                Dim fontsliced As New System.Drawing.Font("Arial", 8)
+                Using fontsliced As New System.Drawing.Font("Arial", 8)
                 ' The -6 lifts the number above the centroid mark.
                 surf.DrawString(i.ToString, fontsliced, Brushes.Black,
                                    New PointF(CSng(Xo + (Me.slicedPolygons(i).centroid.x - MyG.Left) * SCL),
                                               CSng(Yo + (MyG.Top - Me.slicedPolygons(i).centroid.y) * SCL) - 6))
+                End Using
 
             Next i
 
@@ -250,6 +253,8 @@ Public Class classPolygonSlice
         ' The filled shape is added to the caller's path so the caller receives the drawn
         ' geometry.
         GRPD.AddPath(GPath, True)
+        DirectCast(brush1, Brush).Dispose()
+        GPath.Dispose()
 
 
     End Sub
@@ -320,29 +325,31 @@ Public Class classPolygonSlice
         For i As Integer = 1 To poly.vertex.Count - 1
             ' An inactive outgoing link ends the current piece, and that edge is not drawn.
             If poly.vertex(i).linkNextIsInactive Then
-                GPath.CloseFigure()
+                GPath.StartFigure()
                 mypaths.Add(GPath)
 
                 GPath = New System.Drawing.Drawing2D.GraphicsPath
             Else
                 ' The edge is also skipped when its target marks the incoming link inactive.
                 If poly.vertex(poly.vertex(i).linkNext).linkPrevIsInactive Then
+                    GPath.StartFigure()
                     Continue For
                 End If
                 GPath.AddLine(CSng(Xo + (poly.vertex(i).x - MyG.Left) * SCL),
                                  CSng(Yo + (MyG.Top - poly.vertex(i).y) * SCL),
                                  CSng(Xo + (poly.vertex(poly.vertex(i).linkNext).x - MyG.Left) * SCL),
                                  CSng(Yo + (MyG.Top - poly.vertex(poly.vertex(i).linkNext).y) * SCL))
-                Dim font1 As New System.Drawing.Font("Arial", 6)
+                Using font1 As New System.Drawing.Font("Arial", 6)
                 surf.DrawString(thisPathcount.ToString, font1, Brushes.Black,
                                    New PointF(CSng(Xo + (poly.vertex(i).x - MyG.Left) * SCL),
                                               CSng(Yo + (MyG.Top - poly.vertex(i).y) * SCL) - 6))
+                End Using
                 thisPathcount += 1
             End If
         Next i
         ' GRPD is ByRef, so a newly created path reaches the caller.
         If GRPD Is Nothing Then GRPD = New Drawing2D.GraphicsPath
-        GPath.CloseFigure()
+        If thisPathcount = poly.vertex.Count Then GPath.CloseFigure()
         ' The last piece is added even if it holds no lines.
         mypaths.Add(GPath)
 
