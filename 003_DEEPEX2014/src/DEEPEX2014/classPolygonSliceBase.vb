@@ -75,12 +75,13 @@ Public Class classPolygonSliceBase
         ' appends a polygon given by arrays polX(0..n), polY(0..n) into the polygon basePolygon...
         Dim lmn As Integer = basePolygon.vertex.Count
         Dim lmd As Integer = polX.GetUpperBound(0) + 1
+        Dim lastOuter As Integer = basePolygon.vertex(1).linkPrev
         Dim lewmaNext As sNodeCl = basePolygon.vertex(1).clone
         lewmaNext.linkNext = 1
-        lewmaNext.linkPrev = lmn - 1
+        lewmaNext.linkPrev = lastOuter
         basePolygon.vertex(1).linkPrev = lmn
         basePolygon.vertex.Add(lewmaNext)
-        basePolygon.vertex(lmn - 1).linkNext = lmn
+        basePolygon.vertex(lastOuter).linkNext = lmn
         ' polX(0) is skipped, matching the 1-based arrays built by addIsland.
         For jh As Integer = 1 To lmd - 1
             Dim thisRank As Integer = lmn + jh
@@ -231,6 +232,7 @@ Public Class classPolygonSliceBase
                     newvertices(ja).linkNext = array1(count)
             End Select
         Next
+        skoinoi.Dispose()
         Return newvertices
     End Function
 
