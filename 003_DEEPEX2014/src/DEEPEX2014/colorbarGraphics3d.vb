@@ -162,6 +162,7 @@ Module Coloring
         End If
         ' A value below min is mirrored back, so -30 is coloured as 30.
         If posicion < 0 Then posicion = -posicion
+        If posicion > iblue Then posicion = iblue
         '0 - 255
         If posicion <= 255 Then
             color = Color.FromArgb(0, Int(posicion), 255)
