@@ -29,11 +29,10 @@ Public Class connectionBeamToSoil
     Public Sub CreateInterface(ByRef beam As FEgenericBeam3D, ByRef eleid As Integer)
         For i = 0 To nodesSoil.Count - 1
             For j = 0 To beam.beamNodes.Count - 1
-                ' Coordinates must be exactly equal here, without the 0.0001 tolerance used by the
-                ' other connections.
-                If nodesSoil(i).x = beam.beamNodes(j).x Then
-                    If nodesSoil(i).y = beam.beamNodes(j).y Then
-                        If nodesSoil(i).z = beam.beamNodes(j).z Then
+                ' Coordinates are matched within the 0.0001 tolerance used by the other connections.
+                If Math.Abs(nodesSoil(i).x - beam.beamNodes(j).x) < 0.0001 Then
+                    If Math.Abs(nodesSoil(i).y - beam.beamNodes(j).y) < 0.0001 Then
+                        If Math.Abs(nodesSoil(i).z - beam.beamNodes(j).z) < 0.0001 Then
                             Me.nodesBeam.Add(beam.beamNodes(j))
                             Exit For
                         End If
@@ -73,7 +72,7 @@ Public Class connectionBeamToSoil
                     End If
                 End If
             Next    'next node 
-        Else
+        ElseIf connectionType = connectionType_spring Then
             For i = 0 To springElements.Count - 1
                 outputfile.WriteLine("EleDeactivate " + Me.springElements(i).eleid.ToString)
             Next
