@@ -150,13 +150,13 @@ Public Class FEtrack3D
         Next
         'finally take care the slab supports(column or walls and give a certain pattern)
         For i = 0 To BallastInterface_Subsoil.Count - 1
-            ' Coordinates must match exactly, with no geotol. BallastInterface_Ballast stores an
+            ' Coordinates must match within geotol. BallastInterface_Ballast stores an
             ' index into BallastNodes, not a node id, kept in step with BallastInterface_Subsoil.
             ' recordStage pairs the two lists by position.
             For j = 0 To BallastNodes.Count - 1
-                If BallastInterface_Subsoil(i).x = BallastNodes(j).x Then
-                    If BallastInterface_Subsoil(i).y = BallastNodes(j).y Then
-                        If BallastInterface_Subsoil(i).z = BallastNodes(j).z Then
+                If Math.Abs(BallastInterface_Subsoil(i).x - BallastNodes(j).x) <= geotol Then
+                    If Math.Abs(BallastInterface_Subsoil(i).y - BallastNodes(j).y) <= geotol Then
+                        If Math.Abs(BallastInterface_Subsoil(i).z - BallastNodes(j).z) <= geotol Then
                             BallastInterface_Ballast.Add(j)
                             Exit For
                         End If
@@ -322,27 +322,29 @@ Public Class FEtrack3D
             Dim filename As String = FEMsolutionsDirectory & "FEM3D/results/" & "OUTdisp" & CStr(stage_no + 1) & ".txt"
             Dim reader As System.IO.StreamReader
             reader = New System.IO.StreamReader(filename)
+            Try
+                Dim stringArr() As String
+                ' The engine writes one line per node in id order, ids starting at 1, so a first
+                ' ballast id of 501 skips 500 lines. The ballast ids must be consecutive.
+                For i = 1 To BallastNodes(0).id - 1
+                    reader.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
 
-            Dim stringArr() As String
-            ' This assumes ballast node ids are consecutive and the file has one line per node in
-            ' id order. For example, a first ballast id of 501 skips 500 lines.
-            For i = 0 To BallastNodes(0).id - 1
-                reader.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
+                Next
+                For i = 0 To BallastNodes.Count - 1
+                    ' A line that cannot be parsed adds nothing, so that node keeps the sum from
+                    ' earlier stages.
+                    Try
+                        stringArr = reader.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
+                        SoilResults.Dx(i) += CDbl(stringArr(0)) * project.GeneralInfo.ConvLD
+                        SoilResults.Dy(i) += CDbl(stringArr(1)) * project.GeneralInfo.ConvLD
+                        SoilResults.Dz(i) += CDbl(stringArr(2)) * project.GeneralInfo.ConvLD
+                    Catch ex As Exception
 
-            Next
-            For i = 0 To BallastNodes.Count - 1
-                ' A line that cannot be parsed adds nothing, so that node keeps the sum from
-                ' earlier stages.
-                Try
-                    stringArr = reader.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
-                    SoilResults.Dx(i) += CDbl(stringArr(0)) * project.GeneralInfo.ConvLD
-                    SoilResults.Dy(i) += CDbl(stringArr(1)) * project.GeneralInfo.ConvLD
-                    SoilResults.Dz(i) += CDbl(stringArr(2)) * project.GeneralInfo.ConvLD
-                Catch ex As Exception
-
-                End Try
-            Next
-            reader.Close()
+                    End Try
+                Next
+            Finally
+                reader.Close()
+            End Try
         Next
         'get solutions
         SoilResults.getDuMinMax()
