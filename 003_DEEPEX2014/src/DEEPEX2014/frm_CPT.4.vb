@@ -34,8 +34,8 @@ Partial Public Class FRM_CPT
                     ' Catch below, and every numeric case parses this same way.
                     SS = sender(cidx, ridx).Value.ToString
                     ' Bounds are inclusive: with maxV at 10000, 10000 is stored and 10000.5 is
-                    ' not. A value outside the range raises no exception, so this handler changes
-                    ' neither the sample nor the cell. If the text converts to NaN, both
+                    ' not. A value outside the range raises no exception; the sample is left as it
+                    ' was and the cell gets the stored value back. If the text converts to NaN, both
                     ' comparisons are False and it is not stored either.
                     If SS >= minV And SS <= maxV Then
                         MyCPT(idx).Samples(ridx).StartDepth = SS
@@ -43,6 +43,8 @@ Partial Public Class FRM_CPT
                         ' instead of the typed text, so "1e3" is shown as 1000. The sample field
                         ' and the cell then hold the same value.
                         DGR(cidx, ridx).Value = SS
+                    Else
+                        DGR(cidx, ridx).Value = NaNMessage
                     End If
                 Catch ex As Exception
                     ' On failure the pre-edit value goes back as a String, while the success path
@@ -62,6 +64,8 @@ Partial Public Class FRM_CPT
                     If SS >= minV And SS <= maxV Then
                         MyCPT(idx).Samples(ridx).EndDepth = SS
                         DGR(cidx, ridx).Value = SS
+                    Else
+                        DGR(cidx, ridx).Value = NaNMessage
                     End If
                 Catch ex As Exception
                     DGR(cidx, ridx).Value = NaNMessage
@@ -78,6 +82,8 @@ Partial Public Class FRM_CPT
                     If SS >= minV And SS <= maxV Then
                         MyCPT(idx).Samples(ridx).Color = SS
                         DGR(cidx, ridx).Value = SS
+                    Else
+                        DGR(cidx, ridx).Value = NaNMessage
                     End If
                 Catch ex As Exception
                     DGR(cidx, ridx).Value = NaNMessage
@@ -92,6 +98,8 @@ Partial Public Class FRM_CPT
                     If SS >= minV And SS <= maxV Then
                         MyCPT(idx).Samples(ridx).MeanQt = SS
                         DGR(cidx, ridx).Value = SS
+                    Else
+                        DGR(cidx, ridx).Value = NaNMessage
                     End If
                 Catch ex As Exception
                     DGR(cidx, ridx).Value = NaNMessage
@@ -106,6 +114,8 @@ Partial Public Class FRM_CPT
                     If SS >= minV And SS <= maxV Then
                         MyCPT(idx).Samples(ridx).MeanFriction = SS
                         DGR(cidx, ridx).Value = SS
+                    Else
+                        DGR(cidx, ridx).Value = NaNMessage
                     End If
                 Catch ex As Exception
                     DGR(cidx, ridx).Value = NaNMessage
@@ -120,6 +130,8 @@ Partial Public Class FRM_CPT
                     If SS >= minV And SS <= maxV Then
                         MyCPT(idx).Samples(ridx).MeanPhi = SS
                         DGR(cidx, ridx).Value = SS
+                    Else
+                        DGR(cidx, ridx).Value = NaNMessage
                     End If
                 Catch ex As Exception
                     DGR(cidx, ridx).Value = NaNMessage
@@ -134,6 +146,8 @@ Partial Public Class FRM_CPT
                     If SS >= minV And SS <= maxV Then
                         MyCPT(idx).Samples(ridx).MeanSu = SS
                         DGR(cidx, ridx).Value = SS
+                    Else
+                        DGR(cidx, ridx).Value = NaNMessage
                     End If
                 Catch ex As Exception
                     DGR(cidx, ridx).Value = NaNMessage
@@ -148,6 +162,8 @@ Partial Public Class FRM_CPT
                     If SS >= minV And SS <= maxV Then
                         MyCPT(idx).Samples(ridx).MeanGamma = SS
                         DGR(cidx, ridx).Value = SS
+                    Else
+                        DGR(cidx, ridx).Value = NaNMessage
                     End If
                 Catch ex As Exception
                     DGR(cidx, ridx).Value = NaNMessage
@@ -164,6 +180,8 @@ Partial Public Class FRM_CPT
                     If SS >= minV And SS <= maxV Then
                         MyCPT(idx).Samples(ridx).MeanOCR = SS
                         DGR(cidx, ridx).Value = SS
+                    Else
+                        DGR(cidx, ridx).Value = NaNMessage
                     End If
                 Catch ex As Exception
                     DGR(cidx, ridx).Value = NaNMessage
@@ -178,6 +196,8 @@ Partial Public Class FRM_CPT
                     If SS >= minV And SS <= maxV Then
                         MyCPT(idx).Samples(ridx).MeanEs = SS
                         DGR(cidx, ridx).Value = SS
+                    Else
+                        DGR(cidx, ridx).Value = NaNMessage
                     End If
                 Catch ex As Exception
                     DGR(cidx, ridx).Value = NaNMessage
@@ -192,6 +212,8 @@ Partial Public Class FRM_CPT
                     If SS >= minV And SS <= maxV Then
                         MyCPT(idx).Samples(ridx).MeanDr = SS
                         DGR(cidx, ridx).Value = SS
+                    Else
+                        DGR(cidx, ridx).Value = NaNMessage
                     End If
                 Catch ex As Exception
                     DGR(cidx, ridx).Value = NaNMessage
@@ -206,6 +228,8 @@ Partial Public Class FRM_CPT
                     If SS >= minV And SS <= maxV Then
                         MyCPT(idx).Samples(ridx).MeanN60 = SS
                         DGR(cidx, ridx).Value = SS
+                    Else
+                        DGR(cidx, ridx).Value = NaNMessage
                     End If
                 Catch ex As Exception
                     DGR(cidx, ridx).Value = NaNMessage
@@ -221,6 +245,8 @@ Partial Public Class FRM_CPT
                     If SS >= minV And SS <= maxV Then
                         MyCPT(idx).Samples(ridx).MeanIc = SS
                         DGR(cidx, ridx).Value = SS
+                    Else
+                        DGR(cidx, ridx).Value = NaNMessage
                     End If
                 Catch ex As Exception
                     DGR(cidx, ridx).Value = NaNMessage
@@ -235,6 +261,8 @@ Partial Public Class FRM_CPT
                     If SS >= minV And SS <= maxV Then
                         MyCPT(idx).Samples(ridx).MeanG0 = SS
                         DGR(cidx, ridx).Value = SS
+                    Else
+                        DGR(cidx, ridx).Value = NaNMessage
                     End If
                 Catch ex As Exception
                     DGR(cidx, ridx).Value = NaNMessage
@@ -249,6 +277,8 @@ Partial Public Class FRM_CPT
                     If SS >= minV And SS <= maxV Then
                         MyCPT(idx).Samples(ridx).MeanKsbt = SS
                         DGR(cidx, ridx).Value = SS
+                    Else
+                        DGR(cidx, ridx).Value = NaNMessage
                     End If
                 Catch ex As Exception
                     DGR(cidx, ridx).Value = NaNMessage
@@ -263,6 +293,8 @@ Partial Public Class FRM_CPT
                     If SS >= minV And SS <= maxV Then
                         MyCPT(idx).Samples(ridx).MeanSuRatio = SS
                         DGR(cidx, ridx).Value = SS
+                    Else
+                        DGR(cidx, ridx).Value = NaNMessage
                     End If
                 Catch ex As Exception
                     DGR(cidx, ridx).Value = NaNMessage
@@ -277,6 +309,8 @@ Partial Public Class FRM_CPT
                     If SS >= minV And SS <= maxV Then
                         MyCPT(idx).Samples(ridx).MeanM = SS
                         DGR(cidx, ridx).Value = SS
+                    Else
+                        DGR(cidx, ridx).Value = NaNMessage
                     End If
                 Catch ex As Exception
                     DGR(cidx, ridx).Value = NaNMessage
@@ -307,6 +341,8 @@ Partial Public Class FRM_CPT
                     If SS >= minV And SS <= maxV Then
                         MyCPT(idx).Samples(ridx).SBTn = SS
                         DGR(cidx, ridx).Value = SS
+                    Else
+                        DGR(cidx, ridx).Value = NaNMessage
                     End If
                 Catch ex As Exception
                     DGR(cidx, ridx).Value = NaNMessage
@@ -321,6 +357,8 @@ Partial Public Class FRM_CPT
                     If SS >= minV And SS <= maxV Then
                         MyCPT(idx).Samples(ridx).StdDevSu = SS
                         DGR(cidx, ridx).Value = SS
+                    Else
+                        DGR(cidx, ridx).Value = NaNMessage
                     End If
                 Catch ex As Exception
                     DGR(cidx, ridx).Value = NaNMessage
@@ -335,6 +373,8 @@ Partial Public Class FRM_CPT
                     If SS >= minV And SS <= maxV Then
                         MyCPT(idx).Samples(ridx).StdDevPhi = SS
                         DGR(cidx, ridx).Value = SS
+                    Else
+                        DGR(cidx, ridx).Value = NaNMessage
                     End If
                 Catch ex As Exception
                     DGR(cidx, ridx).Value = NaNMessage
@@ -349,6 +389,8 @@ Partial Public Class FRM_CPT
                     If SS >= minV And SS <= maxV Then
                         MyCPT(idx).Samples(ridx).StdDevDr = SS
                         DGR(cidx, ridx).Value = SS
+                    Else
+                        DGR(cidx, ridx).Value = NaNMessage
                     End If
                 Catch ex As Exception
                     DGR(cidx, ridx).Value = NaNMessage
@@ -363,6 +405,8 @@ Partial Public Class FRM_CPT
                     If SS >= minV And SS <= maxV Then
                         MyCPT(idx).Samples(ridx).StdDevQt = SS
                         DGR(cidx, ridx).Value = SS
+                    Else
+                        DGR(cidx, ridx).Value = NaNMessage
                     End If
                 Catch ex As Exception
                     DGR(cidx, ridx).Value = NaNMessage
@@ -377,6 +421,8 @@ Partial Public Class FRM_CPT
                     If SS >= minV And SS <= maxV Then
                         MyCPT(idx).Samples(ridx).StdDevOCR = SS
                         DGR(cidx, ridx).Value = SS
+                    Else
+                        DGR(cidx, ridx).Value = NaNMessage
                     End If
                 Catch ex As Exception
                     DGR(cidx, ridx).Value = NaNMessage
@@ -391,6 +437,8 @@ Partial Public Class FRM_CPT
                     If SS >= minV And SS <= maxV Then
                         MyCPT(idx).Samples(ridx).StdDevN60 = SS
                         DGR(cidx, ridx).Value = SS
+                    Else
+                        DGR(cidx, ridx).Value = NaNMessage
                     End If
                 Catch ex As Exception
                     DGR(cidx, ridx).Value = NaNMessage
@@ -405,6 +453,8 @@ Partial Public Class FRM_CPT
                     If SS >= minV And SS <= maxV Then
                         MyCPT(idx).Samples(ridx).StdDevM = SS
                         DGR(cidx, ridx).Value = SS
+                    Else
+                        DGR(cidx, ridx).Value = NaNMessage
                     End If
                 Catch ex As Exception
                     DGR(cidx, ridx).Value = NaNMessage
@@ -419,6 +469,8 @@ Partial Public Class FRM_CPT
                     If SS >= minV And SS <= maxV Then
                         MyCPT(idx).Samples(ridx).StdDevKsbt = SS
                         DGR(cidx, ridx).Value = SS
+                    Else
+                        DGR(cidx, ridx).Value = NaNMessage
                     End If
                 Catch ex As Exception
                     DGR(cidx, ridx).Value = NaNMessage
@@ -433,6 +485,8 @@ Partial Public Class FRM_CPT
                     If SS >= minV And SS <= maxV Then
                         MyCPT(idx).Samples(ridx).StdDevGamma = SS
                         DGR(cidx, ridx).Value = SS
+                    Else
+                        DGR(cidx, ridx).Value = NaNMessage
                     End If
                 Catch ex As Exception
                     DGR(cidx, ridx).Value = NaNMessage
@@ -447,6 +501,8 @@ Partial Public Class FRM_CPT
                     If SS >= minV And SS <= maxV Then
                         MyCPT(idx).Samples(ridx).StdDevFriction = SS
                         DGR(cidx, ridx).Value = SS
+                    Else
+                        DGR(cidx, ridx).Value = NaNMessage
                     End If
                 Catch ex As Exception
                     DGR(cidx, ridx).Value = NaNMessage
@@ -461,6 +517,8 @@ Partial Public Class FRM_CPT
                     If SS >= minV And SS <= maxV Then
                         MyCPT(idx).Samples(ridx).StdDevG0 = SS
                         DGR(cidx, ridx).Value = SS
+                    Else
+                        DGR(cidx, ridx).Value = NaNMessage
                     End If
                 Catch ex As Exception
                     DGR(cidx, ridx).Value = NaNMessage
@@ -475,6 +533,8 @@ Partial Public Class FRM_CPT
                     If SS >= minV And SS <= maxV Then
                         MyCPT(idx).Samples(ridx).StdDevSuRatio = SS
                         DGR(cidx, ridx).Value = SS
+                    Else
+                        DGR(cidx, ridx).Value = NaNMessage
                     End If
                 Catch ex As Exception
                     DGR(cidx, ridx).Value = NaNMessage
@@ -489,6 +549,8 @@ Partial Public Class FRM_CPT
                     If SS >= minV And SS <= maxV Then
                         MyCPT(idx).Samples(ridx).StdDevEs = SS
                         DGR(cidx, ridx).Value = SS
+                    Else
+                        DGR(cidx, ridx).Value = NaNMessage
                     End If
                 Catch ex As Exception
                     DGR(cidx, ridx).Value = NaNMessage
