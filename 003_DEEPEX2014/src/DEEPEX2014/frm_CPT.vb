@@ -166,7 +166,8 @@ Partial Class FRM_CPT
         Try
 
             For n = 0 To LST_CPT.Items.Count - 1
-                If StrComp(TXTNEW, mytext, CompareMethod.Text) = 0 Then
+                mytext = CStr(LST_CPT.Items.Item(n))
+                If StrComp(TXTNEW, mytext, CompareMethod.Text) = 0 AndAlso n <> nmax Then
                     Throw New Exception("This CPT log name already exists. Enter another CPT log name.")
                 End If
             Next
