@@ -354,7 +354,9 @@ Public Class FRM_Vehicles
         End If
 
         Try
-            Vehicle_Delete(Utemp, UB)
+            Vehicle_Delete(Utemp, I)
+            LST.Items.RemoveAt(I)
+            LST.SelectedIndex = Math.Min(I, LST.Items.Count - 1)
         Catch ex As Exception
 
         End Try
@@ -541,7 +543,7 @@ Public Class FRM_Vehicles
     Private Sub DGR_ACT_AddRow(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewRowEventArgs) Handles DGR_ACT.UserAddedRow
         Dim I As Integer = LST.SelectedIndex
         Try
-            Dim UB = e.Row.Index
+            Dim UB = e.Row.Index - 1
             ReDim Preserve Utemp(I).IsActive(UB)
             ReDim Preserve Utemp(I).Z(UB)
             ReDim Preserve Utemp(I).X(UB)
