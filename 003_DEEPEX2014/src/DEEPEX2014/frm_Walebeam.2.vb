@@ -56,15 +56,14 @@ Partial Public Class frm_Walebeam
         ' Section library edits are applied even when the dialog was cancelled. Every wale beam of
         ' the parent section is recomputed against the new sections.
         If WaleSectionsChangedB Then
-            ' The whole loop is in one Try, so an error on one beam skips all later beams without
-            ' notice.
-            Try
-                For I = 0 To Project3D.DesignSections(MyDSindex).WaleBeams.Count - 1
+            ' Each beam has its own Try, so an error on one beam does not stop the later beams.
+            For I = 0 To Project3D.DesignSections(MyDSindex).WaleBeams.Count - 1
+                Try
                     Dim MyPW As WaleBeam = Project3D.DesignSections(MyDSindex).WaleBeams(I)
                     MyPW.PassSupportCoordinates(Project3D.DesignSections(MyDSindex), 0, Project3D.WaleSections, I, Project3D.HydraulicWalers, Project3D.TimberWalerSections, Project3D)
-                Next
-            Catch ex As Exception
-            End Try
+                Catch ex As Exception
+                End Try
+            Next
 
             ExamineAllLinks(MyDSindex, Project3D.DesignSections)
 
@@ -199,7 +198,7 @@ Partial Public Class frm_Walebeam
 
         TXT_MxULT.Text = Math.Round(tempWresults.MxULT(MyN), P3.GeneralInfo.RoundM)
         TXT_MyULT.Text = Math.Round(tempWresults.MyULT(MyN), P3.GeneralInfo.RoundM)
-        TXT_PultSTR.Text = Math.Round(tempWresults.PULT(MyN), P3.GeneralInfo.RoundM)
+        TXT_PultSTR.Text = Math.Round(tempWresults.PULT(MyN), P3.GeneralInfo.RoundF)
 
         ' SLCHECK row 0 feeds the span labels and row 1 the support labels.
         TXT_SPAN_MxBOTU.Text = Math.Round(tempWresults.SLCHECK(0, MyN).McapXbot, P3.GeneralInfo.RoundM)
@@ -408,7 +407,8 @@ skipit:
                     End If
                     WaleSectionsChangedB = True
                     ' The editor may have removed sections, so the index is clamped again to the
-                    ' new count.
+                    ' new count. MYF.nSelected is not used: it is the editor's standard-segment
+                    ' row (LST_STDL), not a wale section.
                     vindex = Math.Min(vindex, Project3D.HydraulicWalers.Count - 1)
                 End If
             Case 0
