@@ -2068,7 +2068,7 @@ Partial Class FRM_Footing
         Me.TOG_SHAPE_TRIG.Size = New System.Drawing.Size(197, 37)
         Me.TOG_SHAPE_TRIG.SmallImages.Images.AddRange(New Elegant.Ui.ControlImage() {New Elegant.Ui.ControlImage("Normal", CType(resources.GetObject("TOG_SHAPE_TRIG.SmallImages.Images"), System.Drawing.Image))})
         Me.TOG_SHAPE_TRIG.TabIndex = 5
-        Me.TOG_SHAPE_TRIG.Tag = "3"
+        Me.TOG_SHAPE_TRIG.Tag = "2"
         Me.TOG_SHAPE_TRIG.Text = "Triangular pile cap"
         '
         'TOG_SHAPE_CIRC
