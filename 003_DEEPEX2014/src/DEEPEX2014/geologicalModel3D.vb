@@ -146,10 +146,10 @@ Public Class geologicalModel3D
                         End If
                     End If
                 Next
-                ' Below 3, x is offset and y is taken from the slope-m line through each borehole.
+                ' Below 4, x is offset and y is taken from the slope-m line through each borehole.
                 ' Otherwise y is offset and x is solved from the same lines. m is finite and
                 ' nonzero here because the equal-x and equal-y cases were handled above.
-                If min_change < 3 Then
+                If min_change < 4 Then
                     xx.Add(xx1 + area_change(min_change))
                     xx.Add(xx2 + area_change(min_change))
                     xx.Add(xx1 - area_change(min_change))
@@ -841,6 +841,7 @@ Public Class geologicalModel3D
             Next
 
 
+            outputer.Close()
             ' Opens the file with the shell's default program for .txt files.
             System.Diagnostics.Process.Start(Application.StartupPath & Convert.ToString("/outGEOLOGI.txt"))
         End Using
