@@ -76,8 +76,8 @@ Namespace DEEPEX2014
 
                     px = px + dx + dp
                     ' Simple elements are centred against the row height h set above. For example,
-                    ' h = 40 and an element h = 20 give Y = (40 - 20) / 2 + 10 = 20.
-                    If el(ii).simple Then el(ii).origin.Y = CInt((h - el(ii).h) / 2 + 10)
+                    ' h = 40 and an element h = 20 give Y = (40 - 20) / 2 + py = 20 when py = 10.
+                    If el(ii).simple Then el(ii).origin.Y = CInt((h - el(ii).h) / 2 + py)
 
                     el(ii).arrange()
 
