@@ -159,7 +159,7 @@ Partial Module MOD_Footings
         Sub Draw(ByRef g As Graphics, ByRef MyG As GraphSetting, ByVal MyN As Integer, ByVal Xo As Double, ByVal Yo As Double, ByRef MyI As ProjectInformation, ByRef MyPileX As Double, ByRef MyPileY As Double, ByRef P3 As Project3D_Deep, Optional ByVal FootingTHETA As Double = 0, Optional ByVal ConsiderActiveB As Boolean = True)
             With MyI
                 .Left = MyG.Xmin
-                .Right = MyG.Xmin
+                .Right = MyG.Xmax
                 .Top = MyG.Ymax
                 .Bottom = MyG.Ymin
             End With
@@ -191,6 +191,7 @@ Partial Module MOD_Footings
                         Dim PENX As New Pen(Color.Black)
                         PENX.DashStyle = Drawing2D.DashStyle.Dash
                         DET.DrawRotatedPlanExternalOnly(g, Xo, Yo, MyG.ScaleX, MyI.ConvDX, Mod_Math.RAD(ThetaP - localROT - FootingTHETA), MyG, MyPileX, MyPileY, temp, P3.GeneralInfo, PENX)
+                        PENX.Dispose()
 
                     End If
                 Else
