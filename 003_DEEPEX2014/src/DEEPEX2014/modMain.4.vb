@@ -96,7 +96,7 @@ Namespace DEEPEX2014
                     Next
                 End If
             End If
-            If MyW.WallIsInclined = True Then
+            If MyW.WallIsInclined = True AndAlso MyW.UseRT_Wall = False Then
                 For i = 0 To nMAX
                     MyST(i).SurfaceR(j).X += (MyW.Top - MyST(i).SurfaceR(j).Y) * Math.Tan(Mod_Math.RAD(MyW.BetaWall))
                 Next
@@ -402,10 +402,12 @@ REDO_I3:
                     Next
 
                     'PRESCRIBED LOADS                   'STAT NEW 2024.09.03
-                    For I = 0 To DS.PrescribedLoads.Count - 1
-                        DS.PrescribedLoads(I).Z += DZ
-                        DS.PrescribedLoads(I).X += DX
-                    Next                                'STAT NEW 2024.09.03  end
+                    If Not MoveSupportsB Then
+                        For I = 0 To DS.PrescribedLoads.Count - 1
+                            DS.PrescribedLoads(I).Z += DZ
+                            DS.PrescribedLoads(I).X += DX
+                        Next                                'STAT NEW 2024.09.03  end
+                    End If
                     'MOMENT
                     For Each MyML As MOD_PARATIE.MomentLoad In DS.MomentLoads
                         MyML.Move(DX, DZ)
