@@ -44,6 +44,8 @@ Partial Module MOD_Buildings
             Catch ex As Exception
 
             End Try
+            MyFont.Dispose()
+            MyBrush.Dispose()
 
         End Sub
 
@@ -77,6 +79,7 @@ Partial Module MOD_Buildings
             By = Total_Thickness
 
             g.DrawRectangle(myPen, x1, z1, Bx, By)
+            myPen.Dispose()
 
         End Sub
 
@@ -192,7 +195,7 @@ Partial Module MOD_Buildings
             Dim s1, s2, Smat As Double
 
             s1 = SVE(P3.Slabs, MyN, X1w, Zmat, zw1, U1, ST, MyB, MyW, True, MyU, MySoils, DS, False, DS.UseCustomLineMode, SoilCodes(0), False, P3)
-            s2 = SVE(P3.Slabs, MyN, X1w, Zmat, zw2, U2, ST, MyB, MyW, True, MyU, MySoils, DS, False, DS.UseCustomLineMode, SoilCodes(0), False, P3)
+            s2 = SVE(P3.Slabs, MyN, X2w, Zmat, zw2, U2, ST, MyB, MyW, True, MyU, MySoils, DS, False, DS.UseCustomLineMode, SoilCodes(0), False, P3)
 
             ' Mean of the two SVE values times the plan area. For example, s1 = 40, s2 = 60 and a
             ' 10 x 20 plan give 10000.
