@@ -196,7 +196,7 @@ Partial Module MODsoils
             S.Su = CDbl(varStr)
             StrtP = StrtP + varStr.Length + 2
         Else
-            If S.SoilType = 1 Then
+            If bc AndAlso Not bsn AndAlso Not bp Then
                 S.Su = S.c
                 S.c = 0
             Else
@@ -349,7 +349,8 @@ Partial Module MODsoils
         End If
         S.UseParatieResistance = False
         ' This block reads qC, qS and qNK again and replaces the values from the 6.13 block. Files
-        ' older than 8.092 get the defaults set in the Else branch.
+        ' older than 8.092 get the defaults set in the Else branch, but qC, qS and qNK keep the
+        ' values from the 6.13 block when the file has them.
         If MyVER >= 8.092 Then
             varStr = GetTextToChar(e, StrtP, VV, DIVS, True) 'nHammer
             S.nHammer = CDbl(varStr)
@@ -401,9 +402,11 @@ Partial Module MODsoils
             S.SVtot = -1
             S.PIindex = -1
             S.OCR = 1
-            S.qNK = 15
-            S.qC = -1
-            S.qS = -1
+            If MyVER < 6.13 Then
+                S.qNK = 15
+                S.qC = -1
+                S.qS = -1
+            End If
         End If
         If MyVER >= 8.095 Then
             varStr = GetTextToChar(e, StrtP, VV, vbNewLine, True) 'PL
