@@ -111,7 +111,7 @@ Partial Module MODwater
                     Pw(nx, ny).H = ZstageR
                     Set_StandardGWTboundary(Pw, nx, ny, StandardBoundaryGWT.TopRightCorner)
                 Else
-                    For j = 1 To ny - 1
+                    For j = 1 To ny
                         Pw(nx, j).ClosedFlow = False
                         Pw(nx, j).DefinedHead = True
                         Pw(nx, j).Ho = ZstageR
