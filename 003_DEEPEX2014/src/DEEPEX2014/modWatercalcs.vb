@@ -101,8 +101,8 @@ Namespace DEEPEX2014
             End If
 
             'Set far right water values 
-            For i = nxW1R + 2 To nx - 1
-                ' Columns from nxW1R+2 to nx-1 take the right stage's excavation level ZrR as
+            For i = nxW2R + 1 To nx - 1
+                ' Columns from nxW2R+1 to nx-1 take the right stage's excavation level ZrR as
                 ' their head.
                 Iend = Math.Max(Ny_A(i), 1) 'ignore dewatering this function is called within
                 For j = Iend To ny - 1
