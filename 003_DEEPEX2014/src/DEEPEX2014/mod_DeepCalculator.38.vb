@@ -107,7 +107,7 @@ Partial Module MOD_DeepCalculator
         ' Any runtime error, such as an index out of range, ends the routine silently; springs
         ' zeroed before the error stay zeroed.
         On Error GoTo L0
-        If DR_SIDE > 0 Then Elsurface = ST.SurfaceR(0).Y Else Elsurface = ST.SurfaceL(ST.SurfaceL.GetUpperBound(0)).Y
+        If DR_SIDE > 0 Then Elsurface = ST.SurfaceL(ST.SurfaceL.GetUpperBound(0)).Y Else Elsurface = ST.SurfaceR(0).Y
         ' The cut never goes below the active wall bottom. For example, surface 10, depth 3 and
         ' wall bottom 8 give a cut at 8 instead of 7.
         Dim elCut = Math.Max(Elsurface - DepthIgnore, ST.WallBottomActive)
@@ -117,7 +117,7 @@ Partial Module MOD_DeepCalculator
         ' zeroed.
         If elCut > Elsurface Then Exit Sub
 
-        ' A non-positive DR_SIDE measures from the left surface but clears the right-side springs.
+        ' A non-positive DR_SIDE measures from the right surface and clears the right-side springs.
         If DR_SIDE <= 0 Then
             If OptRecordXML Then MyXML.Add_SimpleText("Ignore passive resistance for a depth of " & Math.Round(DepthIgnore, 3) & MyI.UnitL & " on right side.")
             For i = MyW.RES.iExc(MyN) To iCut - 1
