@@ -124,7 +124,7 @@ Partial Module MOD_DrawHelicalPileResults
 
                 Loop
             End If
-            G1.Xmax = ((Math.Abs((G1.Xmax - G1.Xmin) / G1.MajorGridX) - (Int(((G1.Xmax - G1.Xmin) / G1.MajorGridX)))) * G1.MajorGridX) + (G1.Xmax)
+            G1.Xmax = (Math.Ceiling((G1.Xmax - G1.Xmin) / G1.MajorGridX) * G1.MajorGridX) + (G1.Xmin)
             G1.XaxisPen = New Pen(Color.Black)
             G1.XaxisPen.Width = 1
             G1.UseAutoScale = False
@@ -312,6 +312,7 @@ Errexit:
                 MaxXvalue = Math.Max(MaxXvalue, RES.PultGEOtension(MyN))
                 MaxXvalue = Math.Max(MaxXvalue, Math.Abs(RES.Fx(MyN)))
             End If
+            MaxXvalue = Math.Max(MaxXvalue, Mod_Math.Array_FindMax(RES.PYresponse(MyN).P))
             G1.Xmax = MaxXvalue
             G1.Xmin = 0
 
@@ -389,7 +390,7 @@ Errexit:
             G1.UseMinorTickX = True
             G1.UseMinorTickY = False
             G1.ReverseY = True
-            G1.Xtitle = "Compression load P (" & MyInfo.UnitF & ")"
+            G1.Xtitle = If(RES.Fx(MyN) >= 0, "Compression load P (", "Tension load T (") & MyInfo.UnitF & ")"
 
             ''custom Y axis
             Sx = "Settlement "
