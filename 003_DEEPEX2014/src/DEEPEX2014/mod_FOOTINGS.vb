@@ -18,8 +18,8 @@ Partial Public Module MOD_Footings
                 Dim AA As Double = FF(k).THETA * Math.PI / 180
                 ' The drawing band is the centre ± 1.5 × the half size projected on y. For
                 ' example, By=4, Bx=2 and THETA=0 give y ± 3.
-                YB = FF(k).y - 1.5 * (FF(k).By * 0.5 * Math.Cos(AA) + FF(k).Bx * 0.5 * Math.Sin(AA))
-                YT = FF(k).y + 1.5 * (FF(k).By * 0.5 * Math.Cos(AA) + FF(k).Bx * 0.5 * Math.Sin(AA))
+                YB = FF(k).y - 1.5 * (FF(k).By * 0.5 * Math.Abs(Math.Cos(AA)) + FF(k).Bx * 0.5 * Math.Abs(Math.Sin(AA)))
+                YT = FF(k).y + 1.5 * (FF(k).By * 0.5 * Math.Abs(Math.Cos(AA)) + FF(k).Bx * 0.5 * Math.Abs(Math.Sin(AA)))
 
                 If DS.AngleFromY = 0 Then
 
@@ -33,7 +33,7 @@ Partial Public Module MOD_Footings
 
                 Else
 
-                    Dim DD As Double = 1.5 * (FF(k).By * 0.5 * Math.Cos(AA) + FF(k).Bx * 0.5 * Math.Sin(AA))
+                    Dim DD As Double = 1.5 * (FF(k).By * 0.5 * Math.Abs(Math.Cos(AA)) + FF(k).Bx * 0.5 * Math.Abs(Math.Sin(AA)))
                     ' For a skewed section, the zone test uses the same 1.5× half size as the band
                     ' above.
                     If PointIsWithinZone(DS.Staging(0).MyWall.X, DS.Staging(0).MyWall.Y, DS.AngleFromY, DD, DD, FF(k).x, FF(k).y) = False Then
@@ -255,7 +255,7 @@ Partial Public Module MOD_Footings
                     AA = RAD(FT.THETA)
                     Dim VV, RB As Double
                     ' Splits the footing shears using THETA. With THETA=0, VV=Vx and RB=Vy.
-                    VV = FT.Vx(i) * Math.Cos(AA) + FT.Vy(i) * Math.Sin(AA)
+                    VV = FT.Vx(i) * Math.Cos(AA) - FT.Vy(i) * Math.Sin(AA)
                     RB = FT.Vx(i) * Math.Sin(AA) + FT.Vy(i) * Math.Cos(AA)
 
                     ' Lateral loads use the surface at the rotated xp and the same load factor as
