@@ -333,7 +333,7 @@ Partial Module MOD_MicroTunnelHYDcalculator
                         Case 1
                             Ftotal = FluidHydrokineticPressure
                             If MyI.UnitSystem > 1 Then
-                                Ftotal = 70 * MOD_UnitConversions.DetermineUnitConvertorStress(2, MyI.UnitS) 'Stress
+                                Ftotal = FluidHydrokineticPressure 'Stress
                             Else
                                 Ftotal *= 0.144
                             End If
@@ -434,7 +434,7 @@ Partial Module MOD_MicroTunnelHYDcalculator
                 If sb.E = 0 Then sb.E = P3.Steel(0).E  'If steel modulus was not set set it here
                 If sb.Fy = 0 Then sb.Fy = P3.Steel(0).Ft(0)  'We should get here only once
             Else
-                If u.ConstructionSections.Count > 0 Then
+                If u.ConstructionSections.Count > 0 AndAlso TunnelSection.ReturnBasedOnTag(u.ConstructionSections(0).TUNNEL_SECTION_TAG, P3.TunnelSections) IsNot Nothing Then
                     Dim P3TS As TunnelSection = TunnelSection.ReturnBasedOnTag(u.ConstructionSections(0).TUNNEL_SECTION_TAG, P3.TunnelSections)
                     Dim R As Double = P3TS.r
                     Dim t As Double = P3TS.ReturnThickness(P3.Linings)
