@@ -81,7 +81,7 @@ Partial Module MOD_ProjectManagement
                 If Q_TB_S > 0 Then DAT_START = DateAdd(DateInterval.Day, 1, DAT_START)
                 CiTb = Q_TB_R
                 Call Schedule_Task(C, CiTb, Q_D, Prod_SAT, Prod_SUN, C_D, C_SAT, C_SUN, DAT_START, DAT_CUMUL, Ci_Str)
-                CTB_INST_R = Ci_Str
+                CTB_INST_R = Ci_Str * Minst
                 ' coverimencement of wales depends upon completion of rock tiebacks and struts
                 DAT_START = DAT_CUMUL
             Else
@@ -410,7 +410,7 @@ Partial Module MOD_ProjectManagement
 
             ' idle rock excavators due to hauling
             If DAT_S_Rock < DAT_S_Haul Then
-                Call Charge_Downtime(MyN, Minst, C, gen_i, 0, TM, DAT_S_Rock, DAT_S_Haul, DOWNTIME_crew_and_PERIOD)
+                Call Charge_Downtime(MyN, Minst, C, gen_i, 1, TM, DAT_S_Rock, DAT_S_Haul, DOWNTIME_crew_and_PERIOD)
                 Idle_CREW_ID = 1
             End If
         End If
@@ -424,7 +424,7 @@ Partial Module MOD_ProjectManagement
 
             ' idle rock excavators due to hauling
             If DAT_S_Rock < DAT_S_Haul Then
-                Call Charge_Downtime(MyN, Minst, C, gen_i, 0, TM, DAT_S_Haul, DAT_S_Rock, DOWNTIME_crew_and_PERIOD)
+                Call Charge_Downtime(MyN, Minst, C, gen_i, 1, TM, DAT_S_Rock, DAT_S_Haul, DOWNTIME_crew_and_PERIOD)
                 Idle_CREW_ID = 1
             End If
         End If
