@@ -248,6 +248,12 @@ Partial Public Module MOD_SlopeStabl
         S2.UseAvailableNailShearMethod = S1.UseAvailableNailShearMethod
         S2.LimitNegativeAngle = S1.LimitNegativeAngle
         S2.NegAngLim = S1.NegAngLim
+        S2.LimitAngleSmall = S1.LimitAngleSmall
+        S2.PosAngLim = S1.PosAngLim
+        S2.AngleConstraintsEnabled = S1.AngleConstraintsEnabled
+        S2.MinAngle = S1.MinAngle
+        S2.MaxAngle = S1.MaxAngle
+        S2.UseSoftLayerExploration = S1.UseSoftLayerExploration
         S2.ForceUltimateWallShear = S1.ForceUltimateWallShear
 
         S2.UseWavePressures = S1.UseWavePressures
