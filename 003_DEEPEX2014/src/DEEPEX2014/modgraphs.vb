@@ -376,6 +376,8 @@ Partial Public Module MODgraphs
 
 		Catch ex As Exception
 
+		Finally
+			MyBrush.Dispose()
 		End Try
 
 	End Sub
