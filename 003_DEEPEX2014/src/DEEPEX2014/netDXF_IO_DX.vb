@@ -38,9 +38,8 @@ Partial Friend Class netDXF_IO_DX
             fnameTemplate = pr.getFilenameInFolder(pr.settings.settingTemplateName, "DXFtemplates", ".dxf")
             fnameTemplateSettings = pr.getFilenameInFolder(pr.settings.settingTemplateName, "DXFtemplates", ".dxf.xml")
 
-            ' Only the settings file is checked against the not-found marker. The .dxf path is
-            ' loaded as returned.
-            If fnameTemplateSettings <> "\\not found\\" Then
+            ' Both the settings file and the .dxf path are checked against the not-found marker.
+            If fnameTemplateSettings <> "\\not found\\" AndAlso fnameTemplate <> "\\not found\\" Then
                 'template file and settings file exist
                 Dim docModelTemplate As DxfDocument = DxfDocument.Load(fnameTemplate)
                 Dim modelTemplateSettings As templateSettings = New templateSettings().importFromXML(fnameTemplateSettings)
@@ -121,6 +120,8 @@ Partial Friend Class netDXF_IO_DX
                     paperHeight = modelTemplateSettings.paperHeight
                     marginLeftRight = modelTemplateSettings.paperMarginX
                     marginTopBottom = modelTemplateSettings.paperMarginY
+                    ' DXF plot settings hold paper size and margins in millimetres whatever this
+                    ' flag says; it only picks the units the page setup is shown in.
                     plotSettingsPaperUnits = Objects.PlotPaperUnits.Inches
                 End If
 
@@ -210,9 +211,8 @@ Partial Friend Class netDXF_IO_DX
                     '4 Adding label for "sheet x of y"
                     If modelTemplateSettings.labelPageCounterUse Then
                         Dim labelPos As New Vector2(modelTemplateSettings.labelPageCounterPosX, modelTemplateSettings.labelPageCounterPosY)
-                        ' The total counts every viewport minus one, whether exportable or not.
-                        ' Four viewports give "of 3".
-                        Dim labelText As String = String.Format("Sheet {0:0} of {1:0}", counter, pr.viewports.Count - 1)
+                        ' The total counts only the exportable viewports.
+                        Dim labelText As String = String.Format("Sheet {0:0} of {1:0}", counter, Enumerable.Count(pr.viewports, Function(kv) kv.Value.exportableAsLayout))
                         Dim labelCounter As New netDxf.Entities.Text(labelText, labelPos, modelTemplateSettings.labelPageCounterFontSize / dwgPaperMarginR)
                         dxfDoc.AddEntity(labelCounter)
                     End If
