@@ -42,7 +42,7 @@ Public Class postConGeom_Cylinder
         pi = CenterLine.ProjectPointToLine(node.x, node.y, node.z)
         vi = {node.x - pi(0), node.y - pi(1), node.z - pi(2)}
         l = Math.Sqrt(LinearAlgebra3D.dotproduct3D(vi, vi))
-        If Math.Abs(l - R) < 0.000001 Then Return
+        If l = 0 OrElse Math.Abs(l - R) < 0.000001 Then Return
         ' E.g. R = 2 and l = 1 push the node out to twice its distance from the axis.
         node.x = pi(0) + R / l * vi(0)
         node.y = pi(1) + R / l * vi(1)
