@@ -194,7 +194,7 @@ Friend Class reinforcedConcreteLining
 
     ''' <summary>
     ''' The copy starts from the parameterless constructor's defaults for the current unit system,
-    ''' and the fields below overwrite them. Mesh entries are added as they are, without clone.
+    ''' and the fields below overwrite them. Mesh entries are added as clones.
     ''' </summary>
     Public Overrides Function copyme() As Object
         Dim copy As reinforcedConcreteLining = New reinforcedConcreteLining()
@@ -205,7 +205,7 @@ Friend Class reinforcedConcreteLining
         copy.conventional2layer = Me.conventional2layer
         copy.WireMesh.Clear()
         For n1 = 0 To Me.WireMesh.Count - 1
-            copy.WireMesh.Add(WireMesh(n1))
+            copy.WireMesh.Add(WireMesh(n1).clone)
         Next n1
         copy.steelrebarId = Me.steelrebarId
         copy.hasLatticebeam = Me.hasLatticebeam
@@ -217,6 +217,7 @@ Friend Class reinforcedConcreteLining
         copy.steelribid = Me.steelribid
         copy.HasSprayin = Me.HasSprayin
         copy.Ws = Me.Ws
+        copy.Ls = Me.Ls
         copy.Fe3 = Me.Fe3
         copy.UseFiberReinforcement = Me.UseFiberReinforcement
         copy.fiberReinfPercent = Me.fiberReinfPercent
@@ -449,7 +450,7 @@ Friend Class reinforcedConcreteLining
         ElseIf hasrib Then
             If HasSprayin Then Res = Me.Wc * (1 * infoNew.ConvLD)
             If Me.steelribid = -1 Then Me.steelribid = 0
-            Res += rib.BM.A / (Srib * Project3D.GeneralInfo.ConvDX) * Steel(steelribid).E / Concrete(concId).E
+            Res += rib.BM.A / (Srib * infoNew.ConvDX) * Steel(steelribid).E / Concrete(concId).E
         End If
         Return Res
     End Function
@@ -480,7 +481,7 @@ Friend Class reinforcedConcreteLining
         Dim Res As Double = Me.Wc * (1 * Project3D.GeneralInfo.ConvLD) * Concrete(Me.concId).g
         If hasLatticebeam Then
             If HasSprayin Then Res = Res
-            Res += LatticeBeam.A / (LatticeBeam.S * Project3D.GeneralInfo.ConvDX) * Steel(Me.steelribid).g
+            Res += LatticeBeam.A / (LatticeBeam.S * Project3D.GeneralInfo.ConvDX) * Steel(LatticeBeam.MatId).g
         ElseIf hasrib Then
             If HasSprayin Then Res = Res
             If Me.steelribid = -1 Then Me.steelribid = 0
@@ -530,6 +531,7 @@ Friend Class reinforcedConcreteLining
             ' strip width.
             CS.H = 0.8 * Wc + 0.2 * Ws
             CS.Tw = 0.8 * Wc + 0.2 * Ws
+            CS.A = CS.Bf * CS.H
         ElseIf Me.hasLatticebeam And Me.HasSprayin Then
             CS = New ConcreteSection(1)
             CS.Name = Me.name
@@ -568,11 +570,11 @@ Friend Class reinforcedConcreteLining
         ' becomes the top layer and the second the bottom layer. Any other count leaves all four
         ' layers as new empty sets.
         If Me.WireMesh.Count = 2 Then
-            CS.RStop(0) = Me.WireMesh(0)
+            CS.RStop(0) = Me.WireMesh(0).clone
             ' Bar count is the design width over the spacing, truncated: Bf = 48 or 50 with Space
             ' = 12 both give 4.
             CS.RStop(0).N = Int(CS.Bf / CS.RStop(0).Space)
-            CS.RSbot(0) = Me.WireMesh(1)
+            CS.RSbot(0) = Me.WireMesh(1).clone
             ' The second set's cover is measured from the same face as the first, so the bottom
             ' cover is the remainder. Wc = 30 with C = 24 gives 6.
             CS.RSbot(0).C = Me.Wc - Me.WireMesh(1).C
@@ -666,6 +668,9 @@ Friend Class reinforcedConcreteLining
 
         End If
         Me.sectionGraphics.RenderInPicture(graphics)
+        bg.Dispose()
+        HBShom.Dispose()
+        cpen.Dispose()
 
 
     End Sub
