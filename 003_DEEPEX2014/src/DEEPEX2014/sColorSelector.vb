@@ -149,11 +149,15 @@ Public Class sColorSelector
 
                 Dim colorIndex As Integer = 10 * tmpX + 2 * tmpY
                 posY = 4 * Me.itemHeight - tmpY * Me.itemHeight + Me.itemPadding
-                e.Graphics.FillRectangle(New SolidBrush(CalnotoCad.sg_helper.getDXFcolor(colorIndex)), posX, posY, w, h)
+                Using b As New SolidBrush(CalnotoCad.sg_helper.getDXFcolor(colorIndex))
+                    e.Graphics.FillRectangle(b, posX, posY, w, h)
+                End Using
 
                 colorIndex = 10 * tmpX + 2 * tmpY + 1
                 posY = CInt(5.5 * Me.itemHeight + tmpY * Me.itemHeight + Me.itemPadding)
-                e.Graphics.FillRectangle(New SolidBrush(CalnotoCad.sg_helper.getDXFcolor(colorIndex)), posX, posY, w, h)
+                Using b As New SolidBrush(CalnotoCad.sg_helper.getDXFcolor(colorIndex))
+                    e.Graphics.FillRectangle(b, posX, posY, w, h)
+                End Using
             Next
 
         Next
@@ -162,24 +166,34 @@ Public Class sColorSelector
         Dim w2 As Integer = bigW - itemPadding
 
         For i As Integer = 1 To 9
-            e.Graphics.FillRectangle(New SolidBrush(CalnotoCad.sg_helper.getDXFcolor(i)), 0 - bigW + i * bigW, 12 * Me.itemHeight, w2, w2)
+            Using b As New SolidBrush(CalnotoCad.sg_helper.getDXFcolor(i))
+                e.Graphics.FillRectangle(b, 0 - bigW + i * bigW, 12 * Me.itemHeight, w2, w2)
+            End Using
         Next
         ' rest
 
         For i As Integer = 0 To 5
-            e.Graphics.FillRectangle(New SolidBrush(CalnotoCad.sg_helper.getDXFcolor(250 + i)), i * bigW, 14 * Me.itemHeight, w2, w2)
+            Using b As New SolidBrush(CalnotoCad.sg_helper.getDXFcolor(250 + i))
+                e.Graphics.FillRectangle(b, i * bigW, 14 * Me.itemHeight, w2, w2)
+            End Using
         Next
 
         ' Basic colors and greys use the wider bigW cells, so their frame is larger.
-        If overColor < 10 Or overColor >= 250 Then
-            e.Graphics.DrawRectangle(New Pen(Brushes.Black, 2), pX, pY, bigW, bigW)
-        Else
-            e.Graphics.DrawRectangle(New Pen(Brushes.Black, 2), pX, pY, itemWidth, itemHeight)
-        End If
+        Using p As New Pen(Brushes.Black, 2)
+            If overColor < 10 Or overColor >= 250 Then
+                e.Graphics.DrawRectangle(p, pX, pY, bigW, bigW)
+            Else
+                e.Graphics.DrawRectangle(p, pX, pY, itemWidth, itemHeight)
+            End If
+        End Using
 
         ' The selected swatch is drawn after the initial one and overlaps it.
-        e.Graphics.FillRectangle(New SolidBrush(CalnotoCad.sg_helper.getDXFcolor(initialColor)), bigW * 13, zone3start, 2 * bigW, 2 * bigW)
-        e.Graphics.FillRectangle(New SolidBrush(CalnotoCad.sg_helper.getDXFcolor(selectedColor)), bigW * 12, zone3start + Me.itemHeight, 2 * bigW, 2 * bigW)
+        Using b As New SolidBrush(CalnotoCad.sg_helper.getDXFcolor(initialColor))
+            e.Graphics.FillRectangle(b, bigW * 13, zone3start, 2 * bigW, 2 * bigW)
+        End Using
+        Using b As New SolidBrush(CalnotoCad.sg_helper.getDXFcolor(selectedColor))
+            e.Graphics.FillRectangle(b, bigW * 12, zone3start + Me.itemHeight, 2 * bigW, 2 * bigW)
+        End Using
 
     End Sub
 End Class
