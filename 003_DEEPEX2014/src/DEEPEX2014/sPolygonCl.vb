@@ -161,7 +161,7 @@ Namespace DEEPEX2014
         End Function
         ''' <summary>
         ''' A positive sum means clockwise with y pointing up, and a zero sum, e.g. collinear
-        ''' points, also returns True. The last edge ends at slot 0.
+        ''' points, also returns True. The last edge ends at vertex 1.
         ''' </summary>
         Friend Function isClockwise() As Boolean
             Dim area As Double = 0
@@ -171,8 +171,8 @@ Namespace DEEPEX2014
                 Y1 = vertex(i).y
 
                 If i = vertex.Count - 1 Then
-                    X2 = vertex(0).x
-                    Y2 = vertex(0).y
+                    X2 = vertex(1).x
+                    Y2 = vertex(1).y
                 Else
                     X2 = vertex(i + 1).x
                     Y2 = vertex(i + 1).y
@@ -245,6 +245,9 @@ Namespace DEEPEX2014
             '/////DRAW POLYGON PATH
 
             GRPD.AddPath(PolygonGraphic, True)
+            PolygonGraphic.Dispose()
+            CType(pathPolygonBrush, Brush).Dispose()
+            pathDPOlygonPen.Dispose()
 
 
         End Sub
@@ -280,6 +283,9 @@ Namespace DEEPEX2014
             '/////DRAW POLYGON PATH
 
             GRPD.AddPath(PolygonGraphic, True)
+            PolygonGraphic.Dispose()
+            CType(pathPolygonBrush, Brush).Dispose()
+            pathDPOlygonPen.Dispose()
 
 
         End Sub
@@ -309,6 +315,9 @@ Namespace DEEPEX2014
             '/////DRAW POLYGON PATH
 
             GRPD.AddPath(PolygonGraphic, True)
+            PolygonGraphic.Dispose()
+            CType(pathPolygonBrush, Brush).Dispose()
+            pathDPOlygonPen.Dispose()
 
 
         End Sub
@@ -341,6 +350,9 @@ Namespace DEEPEX2014
             '/////DRAW POLYGON PATH
 
             GRPD.AddPath(PolygonGraphic, True)
+            PolygonGraphic.Dispose()
+            CType(pathPolygonBrush, Brush).Dispose()
+            pathDPOlygonPen.Dispose()
 
 
         End Sub
