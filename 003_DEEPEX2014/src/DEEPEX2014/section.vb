@@ -159,7 +159,7 @@ Public Class SteelPipe
         If Dexternal > 0 Then
             ' The casing is a steel ring of wall hexternal, measured inward from Dexternal.
             InputCirPatch(steelid, 15, 3, 0, 0, Dexternal / 2 - hexternal, Dexternal / 2)
-            GJ = GJ + Es / 1.6 * (Math.PI * Dexternal ^ 4 / 64 - Math.PI * (Dexternal - hexternal) ^ 4 / 64)
+            GJ = GJ + Es / 1.6 * (Math.PI * Dexternal ^ 4 / 64 - Math.PI * (Dexternal - 2 * hexternal) ^ 4 / 64)
         End If
     End Sub
 
@@ -186,19 +186,19 @@ Public Class SteelSolidSquare
     Overrides Sub inputSteelSolidSquare(steelid, concid, b, Es, Optional Dgrout = 0, Optional Ec = 0, Optional Dexternal = 0, Optional hexternal = 0)
         d = Math.Max(Math.Max(b, Dgrout), Dexternal)
         InputSqPatch(steelid, 20, 20, -b / 2, -b / 2, b / 2, b / 2)
-        GJ = Es / 1.6 * (2.25 * b ^ 4)
+        GJ = Es / 1.6 * (2.25 * (b / 2) ^ 4)
         If Dgrout > 0 Then
             ' No grout fibers are added up to the square's diagonal. With b = 0.5 the ring starts
             ' only beyond Dgrout ≈ 0.707.
             If Dgrout <= b Then
             ElseIf Dgrout > Math.Sqrt(2) * b Then
                 InputCirPatch(concid, 20, 10, 0, 0, Math.Sqrt(2) * b / 2, Dgrout / 2)
+                GJ = GJ + Ec / 1.4 * (Math.PI * (Dgrout - Math.Sqrt(2) * b) ^ 4 / 64)
             End If
-            GJ = GJ + Ec / 1.4 * (Math.PI * (Dgrout - Math.Sqrt(2) * b) ^ 4 / 64)
         End If
         If Dexternal > 0 Then
             InputCirPatch(steelid, 15, 10, 0, 0, Dexternal / 2 - hexternal, Dexternal / 2)
-            GJ = GJ + Es / 1.6 * (Math.PI * Dexternal ^ 4 / 64 - Math.PI * (Dexternal - hexternal) ^ 4 / 64)
+            GJ = GJ + Es / 1.6 * (Math.PI * Dexternal ^ 4 / 64 - Math.PI * (Dexternal - 2 * hexternal) ^ 4 / 64)
         End If
     End Sub
 
