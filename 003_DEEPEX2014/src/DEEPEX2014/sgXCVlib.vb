@@ -239,12 +239,12 @@ L1:
                 End Select
                 ' mode is never reset, so every LINE and LWPOLYLINE after the ENTITIES section
                 ' header is collected.
-                If mode = "ENTITIES" Then
+                If mode = "ENTITIES" And tag.code = "0" Then
                     Select Case tag.value
                         Case "LINE"
                             ln = New lineType
                             tag = Me.getTag(inStream)
-                            While tag.code <> "0"
+                            While tag.code <> "0" And tag.code <> "-666"
                                 Select Case tag.code
                                     Case "10"
                                         ' Val reads the leading number with '.' as decimal
@@ -276,7 +276,7 @@ L1:
                         Case "LWPOLYLINE"
                             pl = New polylineType
                             tag = Me.getTag(inStream)
-                            While tag.code <> "0"
+                            While tag.code <> "0" And tag.code <> "-666"
                                 Select Case tag.code
                                     Case "10" ' found a vertex
                                         Dim ver As New vertexType
@@ -300,6 +300,7 @@ L1:
                                             Case 0
                                                 pl.closed = False
                                             Case Else
+                                                pl.closed = (lflags And 1) = 1
 
                                         End Select
 
@@ -320,12 +321,15 @@ L1:
             ReDim Preserve lines(lastline)
             Me.lineArray = lines
             maxLine = lastline
+            If Not foundPoly Then lastpolyline = 0
             ReDim Preserve polylines(lastpolyline)
             Me.polylineArray = polylines
             maxPolyLine = lastpolyline
 
+            inStream.Close()
             Return "OK"
 L18:  '  unexpected error
+            If inStream IsNot Nothing Then inStream.Close()
             Return "Not OK"
 
         End Function
