@@ -434,7 +434,7 @@ Module MOD_SubwayOperationsCalculator
             If SH.TotalCost.Yearly.Count = 0 Then Exit Sub
 
             CalculateRidershipRevenueAllYearsOneSet(SH.TotalCost, SC, P3, SH.TotalCost.NoTrainsRunning, SH.TotalCost.NoStations)
-            CalculateRidershipRevenueAllYearsOneSet(SH.NewCosts, SC, P3, SH.NewCosts.NoTrainsRunning, SH.NewCosts.NoStations)
+            If SH.NewCosts.Yearly.Count > 0 Then CalculateRidershipRevenueAllYearsOneSet(SH.NewCosts, SC, P3, SH.NewCosts.NoTrainsRunning, SH.NewCosts.NoStations)
 
         End Sub
         Public Shared Sub CalculateRidershipRevenueAllYearsOneSet(ByRef MyCost As MOD_SubwayOperationalCost.SubwayTotalCostResults, ByRef SC As MOD_SubwayOperationalCost.SubwayOperationalCostProfile, ByRef P3 As MOD_3D_Project.Project3D_Deep, ByRef nTRAINS As Integer, ByRef nSTATIONS As Integer)
