@@ -421,13 +421,13 @@ Public Class supportElement_FEMresults
        Mty_fem(nf - 1), Mby_fem(nf - 1), Qty_fem(nf - 1), Qby_fem(nf - 1)
     End Sub
     ''' <summary>
-    ''' This distance also counts the y offset. Li_fem(0) keeps the zero from ReDim.
+    ''' This distance is taken in the x-z plane, as in calcLi. Li_fem(0) keeps the zero from ReDim.
     ''' </summary>
     Public Sub calcLiOriginal()
         'calcola ascissa curvilinee a partire dalla coordinate
         Dim i As Integer
         For i = 1 To x_fem.GetUpperBound(0)
-            Li_fem(i) = System.Math.Sqrt((x_fem(i) - x_fem(0)) ^ 2 + (z_fem(i) - (z_fem(0))) ^ 2 + (y_fem(i) - y_fem(0)) ^ 2)
+            Li_fem(i) = System.Math.Sqrt((x_fem(i) - x_fem(0)) ^ 2 + (z_fem(i) - (z_fem(0))) ^ 2)
         Next
     End Sub
     ''' <summary>
@@ -560,7 +560,7 @@ Public Class supportElement_FEMresults
                 dza = dz_fem(i) + (Li_current - Li_fem(i)) / (Li_fem(i + 1) - Li_fem(i)) * (dz_fem(i + 1) - dz_fem(i))
                 Dim t As Double
                 Dim l As Double
-                t = Li_current
+                t = Li_current - Li_fem(i)
                 l = Li_fem(i + 1) - Li_fem(i)
                 V(0) = (2 * t ^ 3 - 3 * t ^ 2 * l + l ^ 3) / l ^ 3
                 V(1) = (t ^ 3 * l - 2 * t ^ 2 * l ^ 2 + t * l ^ 3) / l ^ 3
