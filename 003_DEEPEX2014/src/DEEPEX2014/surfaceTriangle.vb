@@ -179,9 +179,14 @@ Public Class surfaceTriangle
         Dim n = Math.Sqrt(nx ^ 2 + ny ^ 2 + nz ^ 2)
         nx = nx / n
         ny = ny / n
-        ' Only nz is made absolute, so it is never negative. nx and ny keep the sign set by the
-        ' vertex order.
-        nz = Math.Abs(nz / n)
+        ' The whole vector is reversed when nz is negative, so nz is never negative and the
+        ' vector stays perpendicular to the triangle.
+        nz = nz / n
+        If nz < 0 Then
+            nx = -nx
+            ny = -ny
+            nz = -nz
+        End If
     End Sub
 
 End Class
