@@ -218,8 +218,8 @@ Partial Public Class systematicFEMmodel3D
                     Continue For
                 End If
                 LAG_PROP = MOD_Walls.Plate3DpropertyGenerator.GenerateFromWallSectionLagging(wALAGG, P3.GeneralInfo, P3)
-                ' iNODES is passed by value here, so node ids used inside do not advance the
-                ' caller's counter. The top-to-bottom variant takes it by reference.
+                ' iNODES is passed by reference here, so node ids used inside advance the
+                ' caller's counter. The top-to-bottom variant also takes it by reference.
                 A_LAG_ELEMENTS = GenerateLaggingPlateElementsBetweenBeams(TABS, nST, NTPNOlimit(iNODE), NTPNOlimit(iNODE + 1), LagNodeTAG(iNODE), LagNodeTAG(iNODE + 1), LAG_PROP, iNODES, LagBasetag)
 
             Else
@@ -540,7 +540,7 @@ Partial Public Class systematicFEMmodel3D
 #Region " Embedded Beam Functions - Lagging,cofferdam template beams slabs retaining wall (could be used,, interior struts, perimeter stabilizing berms"
 
 
-    Public Function GenerateLaggingPlateElementsBetweenBeams(ByRef S As Surface3D, ByRef nST As Integer, ByRef NT1 As NODE, ByRef NT2 As NODE, ByRef BMTAG1 As String, ByRef BMTAG2 As String, ByVal LAG_PROP As Plate3Dproperties, ByVal iNODES As Integer, LAG_BASE_TAG As String) As List(Of FEslab3D)
+    Public Function GenerateLaggingPlateElementsBetweenBeams(ByRef S As Surface3D, ByRef nST As Integer, ByRef NT1 As NODE, ByRef NT2 As NODE, ByRef BMTAG1 As String, ByRef BMTAG2 As String, ByVal LAG_PROP As Plate3Dproperties, ByRef iNODES As Integer, LAG_BASE_TAG As String) As List(Of FEslab3D)
 
 
         'this approach only consider the main element NT1 AND NT2 (the one defining the lagging's face, the other jus as ends
@@ -549,10 +549,10 @@ Partial Public Class systematicFEMmodel3D
         Dim ZBOT = DEEPEX2014.systematicFEMmodel3D.GetSurfaceElevationAtEdgePointStageList(S, NT2, nST, NT2, True)
 
 
-        ' With fewer than two stage elevations no strip can be formed, and Nothing is returned
-        ' instead of an empty list.
+        ' With fewer than two stage elevations no strip can be formed, and an empty list is
+        ' returned.
         If Not (ZTOP.Count > 1) Then
-            Return Nothing
+            Return New List(Of FEslab3D)()
         Else
             X = Math.Sqrt((NT2.X - NT1.X) ^ 2 + (NT2.Y - NT1.Y) ^ 2 + (NT2.Z - NT1.Z) ^ 2)
 
@@ -578,9 +578,11 @@ Partial Public Class systematicFEMmodel3D
                     iNODES = iNODES + 1
                     NLAGGING.Add(New FEnode3D(iNODES, NT2.X, NT2.Y, ZBOT(j - 1), 0))
                     If ZBOT(j) < ZBOT(j - 1) Then
+                        iNODES = iNODES + 1
                         NLAGGING.Add(New FEnode3D(iNODES, NT2.X, NT2.Y, ZBOT(j), 0))
                     End If
                     If ZTOP(j) < ZTOP(j - 1) Then
+                        iNODES = iNODES + 1
                         NLAGGING.Add(New FEnode3D(iNODES, NT1.X, NT1.Y, ZTOP(j), 0))
                     End If
                     'create the tag and then the list into the ELAG
