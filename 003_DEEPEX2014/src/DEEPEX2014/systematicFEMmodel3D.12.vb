@@ -8,7 +8,7 @@ Partial Public Class systematicFEMmodel3D
         For Each wall In walls
             Dim PsSx(), PsSy() As Double
             Dim norm(2) As Double
-            norm = wall.WallPlane.norm
+            norm = CType(wall.WallPlane.norm.Clone(), Double())
             ' When the project has no tiebacks, the normal is reversed. This swaps which face gets
             ' the negative pressure and which the positive.
             If MOD_3D_Project.Project3D.Tiebacks.Count = 0 Then
