@@ -617,7 +617,8 @@ Partial Public Class systematicFEMmodel3D
                     ColVal = Color.White
                     scaleVal = Coloring.getColorBarPosition(SoilResults.txy(i), vmin, vmax, False)
                 Case 4
-                    ColVal = Coloring.getColor(SoilResults.txz(i), SoilResults.txzmin, vmin, vmax)
+                    ColVal = Coloring.getColor(SoilResults.txz(i), vmin, vmax, False)
+                    ColVal = Color.White
                     scaleVal = Coloring.getColorBarPosition(SoilResults.txz(i), vmin, vmax, False)
                 Case 5
                     ColVal = Coloring.getColor(SoilResults.tyz(i), vmin, vmax, False)
