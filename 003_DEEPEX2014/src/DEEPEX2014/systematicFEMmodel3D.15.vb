@@ -20,7 +20,9 @@ Partial Public Class systematicFEMmodel3D
     ''' </summary>
     Public Function getScale()
         Dim [dim], scale As Double
-        [dim] = Math.Max(Math.Abs(boxZi - boxZi), Math.Max(Math.Abs(boxXi - boxXf), Math.Abs(boxYi - boxYi)))
+        [dim] = Math.Max(Math.Abs(boxXi - boxXf), Math.Abs(boxYi - boxYf))
+        ' addBoxDimensions sets no boxZf; the box top is the mesh's zf once the mesh is built.
+        If Mesh3D IsNot Nothing Then [dim] = Math.Max([dim], Math.Abs(Mesh3D.zf - boxZi))
         scale = 0
         scale = Math.Max(scale, Math.Max(Math.Abs(SoilResults.Dxmin), Math.Abs(SoilResults.Dxmax)))
         scale = Math.Max(scale, Math.Max(Math.Abs(SoilResults.Dymin), Math.Abs(SoilResults.Dymax)))
