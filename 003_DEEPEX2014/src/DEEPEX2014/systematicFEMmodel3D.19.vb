@@ -320,20 +320,21 @@ Partial Class systematicFEMmodel3D
     Friend Sub readStress(ByRef stresses(,) As Double, ByRef stgid As Integer)
         ' Reads OUTstress(stgid + 1). Stage 0 maps to OUTstress1.txt.
         Dim infile = FEMsolutionsDirectory + "FEM3D/results/OUTstress" & stgid + 1 & ".txt"
-        Dim inreader As StreamReader = New StreamReader(infile)
-        Dim dline() As String
-        ' Expects at least NumberofElements + 1 lines. A shorter file makes ReadLine return
-        ' Nothing and Split throw. A line with more than 34 tokens overflows the stresses array.
-        For i As Integer = 1 To NumberofElements + 1
-            dline = inreader.ReadLine().Split(New String() {" ", vbTab}, System.StringSplitOptions.RemoveEmptyEntries)
-            ' The engine writes "id deactivate" for an element switched off in the stage (an
-            ' excavated soil element): its row stays zero.
-            If dline(1) = "deactivate" Then Continue For
-            For j = 0 To dline.GetUpperBound(0)
-                stresses(i - 1, j) = CDbl(dline(j))
+        Using inreader As StreamReader = New StreamReader(infile)
+            Dim dline() As String
+            ' Expects at least NumberofElements + 1 lines. A shorter file makes ReadLine return
+            ' Nothing and Split throw. A line with more than 34 tokens overflows the stresses array.
+            For i As Integer = 1 To NumberofElements + 1
+                dline = inreader.ReadLine().Split(New String() {" ", vbTab}, System.StringSplitOptions.RemoveEmptyEntries)
+                ' The engine writes "id deactivate" for an element switched off in the stage (an
+                ' excavated soil element): its row stays zero.
+                If dline(1) = "deactivate" Then Continue For
+                For j = 0 To dline.GetUpperBound(0)
+                    stresses(i - 1, j) = CDbl(dline(j))
+                Next
             Next
-        Next
-        inreader.Close()
+            inreader.Close()
+        End Using
     End Sub
 
     Friend Sub PassGlobalResults(ByRef MyN As Integer, Optional ExitOnReset As Boolean = False)
