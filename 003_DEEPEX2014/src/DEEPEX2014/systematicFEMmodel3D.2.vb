@@ -412,6 +412,7 @@ Partial Class systematicFEMmodel3D
                 Select Case WEL3D.TOP_CONNECTION_TYPE
                     Case 1 'normal connection
                         FromMainElementTag = WEL3D.TOP_CONNECTED_ITEM_TAG
+                        temp = getComponent(FromMainElementTag)
                     Case 2 'forced fixity (slab)
                         FromMainElementTag = WEL3D.TOP_CONNECTED_ITEM_TAG
                         temp = getComponent(FromMainElementTag)
@@ -442,9 +443,11 @@ Partial Class systematicFEMmodel3D
                 End If
                 'Bottom connections of each wall element
                 FromMainElementTag = ""
+                WallConnVal = freeFixity
                 Select Case WEL3D.BOT_CONNECTION_TYPE
                     Case 1 'normal connection
                         FromMainElementTag = WEL3D.BOT_CONNECTED_ITEM_TAG
+                        temp = getComponent(FromMainElementTag)
                     Case 2 'forced fixity (slab)
                         FromMainElementTag = WEL3D.BOT_CONNECTED_ITEM_TAG
                         temp = getComponent(FromMainElementTag)
@@ -538,8 +541,10 @@ Partial Class systematicFEMmodel3D
                         Select Case TempwallSegment.ConnectionEndFixityType
                             Case 1
                                 WallConnVal = val
+                                usecustomValue = False
                             Case 2
                                 WallConnVal = hinge
+                                usecustomValue = False
                             Case 3 'dx
                                 connectionFEM3D = project.WallPerimeters(i).SEGS(t).FEMConnectEND.clone
                                 usecustomValue = True
