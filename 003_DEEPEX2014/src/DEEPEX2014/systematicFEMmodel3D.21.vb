@@ -189,6 +189,7 @@ jumpjp:
                     If soilElements(i).IsWithin(pp.x, pp.y, pp.z) = True Then
                         Dim disP0() As Double = soilElements(i).InterpolateDisplacement3D(pp.x, pp.y, pp.z)
                         Dim disP As New Node3D With {.X = disP0(0), .Y = disP0(1), .Z = -disP0(2)}
+                        res.Add(disP)
                         GoTo jumpjp
                     End If
                 Next
@@ -205,6 +206,7 @@ jumpjp:
                     If soilElements(i).IsWithin(pp.X, pp.Y, pp.Z) = True Then
                         Dim disP0() As Double = soilElements(i).InterpolateDisplacement3D(pp.X, pp.Y, pp.Z)
                         Dim disP As New Node3D With {.X = disP0(0), .Y = disP0(1), .Z = -disP0(2)}
+                        res.Add(disP)
                         GoTo jumpjp
                     End If
                 Next
