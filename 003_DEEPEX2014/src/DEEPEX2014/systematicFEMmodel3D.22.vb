@@ -140,12 +140,14 @@ Partial Public Class systematicFEMmodel3D
         Dim myIND0 As Integer = 0
         Dim myIND1 As Integer = myZmaxINDEX
         Dim myINC As Integer = +1
+        Dim dT As Double = TolLength
         ' Points are stored top-down. If node 0 is lower, the loop runs from the last index back
         ' to 0. With 5 nodes, node 0 at z = -10 and node 4 at z = 0, k runs 4, 3, 2, 1, 0, and kk
         ' = 0 is the top.
         If r.pileSegments(0).beamNodes(0).z < r.pileSegments(0).beamNodes(myZmaxINDEX).z Then
             SwapValues(myIND0, myIND1)
             myINC = -1
+            dT = -TolLength
         End If
         Dim kk As Integer = -1
         Dim DistX As Double
@@ -167,28 +169,28 @@ Partial Public Class systematicFEMmodel3D
                 ' stored in reverse.
                 DistX = Math.Sqrt((r.pileSegments(0).beamNodes(0).x - r.pileSegments(0).beamNodes(k).x) ^ 2 + (r.pileSegments(0).beamNodes(0).y - r.pileSegments(0).beamNodes(k).y) ^ 2 + (r.pileSegments(0).beamNodes(0).z - r.pileSegments(0).beamNodes(k).z) ^ 2)
 
-                MyRes.StressPoints(MyN).PYpileRES(kk).Paxial = -r.pileSegments(0).GetN(DistX - TolLength)
-                MyRes.StressPoints(MyN).PYpileRES(kk).PaxialBot = -r.pileSegments(0).GetN(DistX + TolLength)
+                MyRes.StressPoints(MyN).PYpileRES(kk).Paxial = -r.pileSegments(0).GetN(DistX - dT)
+                MyRes.StressPoints(MyN).PYpileRES(kk).PaxialBot = -r.pileSegments(0).GetN(DistX + dT)
 
 
-                MyRes.StressPoints(MyN).PYpileRES(kk).MTOP_XX = r.pileSegments(0).getM1(DistX - TolLength)
-                MyRes.StressPoints(MyN).PYpileRES(kk).MBOT_XX = r.pileSegments(0).getM1(DistX + TolLength)
-                MyRes.StressPoints(MyN).PYpileRES(kk).MTOP_YY = r.pileSegments(0).getM2(DistX - TolLength)
-                MyRes.StressPoints(MyN).PYpileRES(kk).MBOT_YY = r.pileSegments(0).getM2(DistX + TolLength)
+                MyRes.StressPoints(MyN).PYpileRES(kk).MTOP_XX = r.pileSegments(0).getM1(DistX - dT)
+                MyRes.StressPoints(MyN).PYpileRES(kk).MBOT_XX = r.pileSegments(0).getM1(DistX + dT)
+                MyRes.StressPoints(MyN).PYpileRES(kk).MTOP_YY = r.pileSegments(0).getM2(DistX - dT)
+                MyRes.StressPoints(MyN).PYpileRES(kk).MBOT_YY = r.pileSegments(0).getM2(DistX + dT)
                 ' Only displacements are scaled by ConvLD here. Forces and moments are stored as
                 ' the FE model returns them.
                 MyRes.StressPoints(MyN).PYpileRES(kk).DX = r.pileSegments(0).GetDX(DistX) * conv
                 MyRes.StressPoints(MyN).PYpileRES(kk).DY = r.pileSegments(0).GetDY(DistX) * conv
                 MyRes.StressPoints(MyN).PYpileRES(kk).DZ = r.pileSegments(0).GetDZ(DistX) * conv
 
-                MyRes.StressPoints(MyN).PYpileRES(kk).VTOP_XX = r.pileSegments(0).getQ1(DistX - TolLength)
-                MyRes.StressPoints(MyN).PYpileRES(kk).VBOT_XX = r.pileSegments(0).getQ1(DistX + TolLength)
-                MyRes.StressPoints(MyN).PYpileRES(kk).VTOP_YY = r.pileSegments(0).getQ2(DistX - TolLength)
-                MyRes.StressPoints(MyN).PYpileRES(kk).VBOT_YY = r.pileSegments(0).getQ2(DistX + TolLength)
+                MyRes.StressPoints(MyN).PYpileRES(kk).VTOP_XX = r.pileSegments(0).getQ1(DistX - dT)
+                MyRes.StressPoints(MyN).PYpileRES(kk).VBOT_XX = r.pileSegments(0).getQ1(DistX + dT)
+                MyRes.StressPoints(MyN).PYpileRES(kk).VTOP_YY = r.pileSegments(0).getQ2(DistX - dT)
+                MyRes.StressPoints(MyN).PYpileRES(kk).VBOT_YY = r.pileSegments(0).getQ2(DistX + dT)
 
 
             Next
-            ' At the top point Paxial takes the reading at DistX + TolLength. The head loads below
+            ' At the top point Paxial takes the Bot reading, just below the head. The head loads below
             ' come from the Bot side of point 0.
             MyRes.StressPoints(MyN).PYpileRES(0).Paxial = MyRes.StressPoints(MyN).PYpileRES(0).PaxialBot
             ' The axial force is split by sign. Paxial = 120 gives Fx 120 and FxTension 0, and
@@ -345,7 +347,7 @@ Partial Public Class systematicFEMmodel3D
                 HH = ii
             End If
         Next
-        If HH = maxStg Then
+        If HH = maxStg AndAlso Me.IsCalculated(maxStg) Then
             sum(0, CurrCol) = "All stages calculated"
         Else
             sum(0, CurrCol) = "Calculated to stage " & HH
