@@ -444,7 +444,8 @@ Partial Public Class systematicFEMmodel3D
             End If
             If ConnectEndToStart = False Then
                 ' New slabs were appended from StartItem on. Existing slabs 0 to StartItem - 1
-                ' that share two nodes get linked to Items(StartItem).
+                ' that share two nodes get linked to Items(StartItem), and to the last item when it
+                ' is another one.
                 If ExamineConnectionsToExisting = False And StartItem > 0 Then
                     'a fast way to connect to existing, only do one way is possible for now.
 
@@ -458,7 +459,7 @@ Partial Public Class systematicFEMmodel3D
                             Items(StartItem).addSlabToSlabConnection(Items(iSelect).tag, 2, 9 * 10 ^ 7, 9 * 10 ^ 7, 9 * 10 ^ 7, lim, lim, lim)
                         Next
                         For Each iSelect In FEslabConnectedIndexes(lastitem, 0, StartItem - 1)
-                            Items(StartItem).addSlabToSlabConnection(Items(iSelect).tag, 2, 9 * 10 ^ 7, 9 * 10 ^ 7, 9 * 10 ^ 7, lim, lim, lim)
+                            Items(lastitem).addSlabToSlabConnection(Items(iSelect).tag, 2, 9 * 10 ^ 7, 9 * 10 ^ 7, 9 * 10 ^ 7, lim, lim, lim)
                         Next
                     End If
                 End If
