@@ -447,7 +447,10 @@ Partial Public Class systematicFEMmodel3D
         Dim Krcon As Double = 3000 * 100
         Dim TAG_CONNECTED As New List(Of String)
         Dim BaseWallSlabIndex = New List(Of Integer)
+        Dim BaseWallIndex = New List(Of Integer)
+        Dim iKwall As Integer = -1
         For Each kwall In project.BasementWalls
+            iKwall += 1
 
             If kwall.ConnectionTypeGeneral = EnumConnectorItemLocation.None Then
                 Dim K0n As New List(Of FEnode3D)
@@ -467,6 +470,7 @@ Partial Public Class systematicFEMmodel3D
                 Dim sectioncSpacing = 3 * project.FEM3D_modelproperties.cref_Slab
                 walls.Add(New FEslab3D(kwall.TAG, K0n, newPROP.d, newPROP, sectioncSpacing, STAGE_element_exist, False, {0, 0, 1}, {(kwall.N2.X - kwall.N1.X) / L, (kwall.N2.Y - kwall.N1.Y) / L, 0}))
                 BaseWallSlabIndex.Add(walls.Count - 1)
+                BaseWallIndex.Add(iKwall)
             Else
 
 
@@ -476,7 +480,7 @@ Partial Public Class systematicFEMmodel3D
         Next
         For iBasementWallConnection = 0 To BaseWallSlabIndex.Count - 1
 
-            Dim basementwallconnection = project.BasementWalls(iBasementWallConnection)
+            Dim basementwallconnection = project.BasementWalls(BaseWallIndex(iBasementWallConnection))
             Dim WallSlabelement = walls(BaseWallSlabIndex(iBasementWallConnection))
             'only the 4 joints for wall orientated i the plane not in plan
             BasementWallAddConnection(WallSlabelement, TAG_CONNECTED, basementwallconnection.ConnectionBot)
@@ -500,8 +504,8 @@ Partial Public Class systematicFEMmodel3D
             ' connector silently through the Catch.
             Dim oItemSlab As MOD_BasementWall.BasementWall = oItem
             If oItemSlab IsNot Nothing Then
-                Dim ok1 = o.ConnectionItemTag & "x" & oItemSlab.TAG
-                Dim ok2 = oItemSlab.TAG & "x" & o.ConnectionItemTag
+                Dim ok1 = walli.tag & "x" & oItemSlab.TAG
+                Dim ok2 = oItemSlab.TAG & "x" & walli.tag
                 ' Both key orders are stored, so the pair is not connected again from the other
                 ' wall.
                 If Not TAG_CONNECTED.Contains(ok1) And Not TAG_CONNECTED.Contains(ok2) Then
