@@ -362,7 +362,7 @@ Partial Public Class systematicFEMmodel3D
                                 Dim mywallitem = vlist(0)
                                 Dim wallseg = project.WallPerimeters(myITEMINDEX.Index1).SEGS(myITEMINDEX.Index2)
 
-                                IswallSeg = UseContinuousWallModelForWallSegment(wallseg, project.WallPerimeters(nd))
+                                IswallSeg = UseContinuousWallModelForWallSegment(wallseg, project.WallPerimeters(myITEMINDEX.Index1))
                                 If IswallSeg = False Then
                                     Dim wstest = wallseg.GetItemList(project)
                                     Dim gsegment = wallseg.GetSegmentDx(project)
@@ -470,7 +470,7 @@ Partial Public Class systematicFEMmodel3D
                                     Dim mywallitem = vlist(0)
                                     Dim wallseg = project.WallPerimeters(myITEMINDEX.Index1).SEGS(myITEMINDEX.Index2)
 
-                                    IswallSeg = UseContinuousWallModelForWallSegment(wallseg, project.WallPerimeters(nd))
+                                    IswallSeg = UseContinuousWallModelForWallSegment(wallseg, project.WallPerimeters(myITEMINDEX.Index1))
                                     If IswallSeg = False Then
                                         Dim wstest = wallseg.GetItemList(project)
                                         Dim gsegment = wallseg.GetSegmentDx(project)
