@@ -253,7 +253,7 @@ Partial Class systematicFEMmodel3D
 
 
         For i = 0 To Lwd
-            NodeID += i
+            If i > 0 Then NodeID += 1
             Nodes.Add(New FEnode3D(NodeID, perimeter(i).X, perimeter(i).Y, perimeter(i).Z, 0))
 
 
