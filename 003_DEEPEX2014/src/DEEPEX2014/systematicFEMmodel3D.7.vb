@@ -271,7 +271,7 @@ Partial Public Class systematicFEMmodel3D
                             ' sl1.
                             Dim MatchWallindex As Integer = IndexL.IndexOf(MatchWall)
                             If MatchWallindex >= 0 Then
-                                wm.foundations(currenIndex).slab.addSlabToSlabConnection(sl1(MatchWallindex), 0, 900000.0#, 900000.0#, 900000.0#, 1.0#, 1.0#, 1.0#)
+                                wm.foundations(FootIndex(kk)).slab.addSlabToSlabConnection(sl1(MatchWallindex), 0, 900000.0#, 900000.0#, 900000.0#, 1.0#, 1.0#, 1.0#)
                             End If
                         End If
                     End If
@@ -400,7 +400,7 @@ Partial Public Class systematicFEMmodel3D
 
 
 
-            mypile.ModifyProperties(LeleList(0).E,
+            mypile.ModifyProperties(LeleList(i).E,
                                         LeleList(i).G,
                                         LeleList(i).A,
                                         LeleList(i).Iy,
