@@ -133,14 +133,14 @@ Partial Module Reports
 
                 PlotTube(g, CInt(myI.alpha), True, 25, TubeSpot, myI)
 
-                If Not MySite.MyKeyPlan Is Nothing Then
+                If Not MyS.MyKeyPlan Is Nothing Then
                     ' A failure while drawing the key plan is swallowed, so the page is still
                     ' produced, just without it.
                     Try
                         ' Example: a key image 75 px high gives 0.5. Any image 150 px or taller
                         ' gives 1.0.
-                        Dim ScaleKey As Double = Math.Min(1.0, MySite.MyKeyPlan.ImageTemp.Height / 150.0)
-                        MySite.MyKeyPlan.DrawMyKeyImage(g, MySite, ScaleKey, True, 150, TubeSpot, True, MyIndex, False, MyS.myPrefs)
+                        Dim ScaleKey As Double = Math.Min(1.0, MyS.MyKeyPlan.ImageTemp.Height / 150.0)
+                        MyS.MyKeyPlan.DrawMyKeyImage(g, MyS, ScaleKey, True, 150, TubeSpot, True, MyIndex, False, MyS.myPrefs)
 
                     Catch ex As Exception
 
@@ -220,6 +220,7 @@ Partial Module Reports
                 Dim ImgA As Image = myGraphA.GraphControl.GetImage
                 g.Clear(Color.White)
                 g.DrawImage(ImgA, 0, 0)
+                ImgA.Dispose()
 
                 ' The pane is square and starts at y 50, so its bottom edge is 50 + (TemplateWidth
                 ' - 150) = TemplateWidth - 100. The info strip starts exactly there.
@@ -230,10 +231,10 @@ Partial Module Reports
                 g.FillRectangle(Brushes.White, 0, myY, TemplateWidth, 200)
                 PlotTube(g, CInt(myI.alpha), True, 25, myY, myI)
 
-                If Not MySite.MyKeyPlan Is Nothing Then
+                If Not MyS.MyKeyPlan Is Nothing Then
                     Try
-                        Dim ScaleKey As Double = Math.Min(1.0, MySite.MyKeyPlan.ImageTemp.Height / 150.0)
-                        MyS.MyKeyPlan.DrawMyKeyImage(g, MySite, ScaleKey, True, 225, myY, True, MyIndex, False, MyS.myPrefs)
+                        Dim ScaleKey As Double = Math.Min(1.0, MyS.MyKeyPlan.ImageTemp.Height / 150.0)
+                        MyS.MyKeyPlan.DrawMyKeyImage(g, MyS, ScaleKey, True, 225, myY, True, MyIndex, False, MyS.myPrefs)
 
                     Catch ex As Exception
 
@@ -310,6 +311,7 @@ Partial Module Reports
                 Dim ImgA As Image = myGraphA.GraphControl.GetImage
                 g.Clear(Color.White)
                 g.DrawImage(ImgA, 0, 0)
+                ImgA.Dispose()
 
                 Dim myY As Integer = TemplateWidth - 100
 
@@ -318,8 +320,8 @@ Partial Module Reports
 
                 If Not MyS.MyKeyPlan Is Nothing Then
                     Try
-                        Dim ScaleKey As Double = Math.Min(1.0, MySite.MyKeyPlan.ImageTemp.Height / 150.0)
-                        MyS.MyKeyPlan.DrawMyKeyImage(g, MySite, ScaleKey, True, 225, myY, True, MyIndex, False, MyS.myPrefs)
+                        Dim ScaleKey As Double = Math.Min(1.0, MyS.MyKeyPlan.ImageTemp.Height / 150.0)
+                        MyS.MyKeyPlan.DrawMyKeyImage(g, MyS, ScaleKey, True, 225, myY, True, MyIndex, False, MyS.myPrefs)
                     Catch ex As Exception
 
                     End Try
