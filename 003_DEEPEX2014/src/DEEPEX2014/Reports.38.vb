@@ -57,6 +57,8 @@ Partial Module Reports
                 g.Clear(Color.White)
                 g.DrawImage(imgGraphTime, 0, 0)
                 g.DrawImage(imgGraphTimeRate, 0, ImageHeight)
+                imgGraphTime.Dispose()
+                imgGraphTimeRate.Dispose()
 
                 'Draw the plan view (top right)
                 PlotTube(g, CInt(myI.alpha), True, 25, TubeSpot, myI, 1)
@@ -85,6 +87,8 @@ Partial Module Reports
             Catch ex As Exception
                 ' Any failure returns Nothing, so callers must handle a missing section.
                 Return Nothing
+            Finally
+                g.Dispose()
             End Try
         End Function
 
@@ -142,6 +146,8 @@ Partial Module Reports
             MOD_InclinoGraphController.InclinoGraphGenerator.GenerateTimeGraphsForInclinometersZone(GraphRate, MyS.Inclinometers, 0, 5)
             x = GraphRate.GraphControl.GetImage
             g.DrawImage(x, 0, 0)
+            x.Dispose()
+            g.Dispose()
 
             'Insert the specific graphs 
             MyDexXtraReportBuilder.addImage(0, bmp)
@@ -213,14 +219,17 @@ Partial Module Reports
 
                         myGraph.Refresh()
 
-                        x = myGraph.GraphControl.GetImage
+                        Dim xFull As Drawing.Image = myGraph.GraphControl.GetImage
                         ' Each captured graph is scaled to 70 percent before it is placed in its
                         ' slot.
-                        ZoomImage(0.7, x, x, 0, 0)
+                        ZoomImage(0.7, xFull, x, 0, 0)
+                        xFull.Dispose()
 
                         g.DrawImage(x, i * dwidth, 0)
+                        x.Dispose()
                     End If
                 Next
+                g.Dispose()
                 MyDexXtraReportBuilder.addImage(0, bmp)
             End If
             Return MyDexXtraReportBuilder.getReport
