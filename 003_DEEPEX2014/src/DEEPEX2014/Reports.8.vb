@@ -321,7 +321,7 @@ Partial Module Reports
                 Dim MyfileName As String = MyProjectFilename
                 ' Long paths keep the first 5 and last 60 characters joined by "..". For example,
                 ' a 100 character path becomes 5 + 2 + 60 = 67 characters.
-                If MyfileName.Length > 60 Then
+                If MyfileName.Length > 67 Then
                     MyfileName = MyProjectFilename.Substring(0, 5) & ".." & MyProjectFilename.Substring(MyfileName.Length - 60)
                 End If
                 ' A new Bitmap starts transparent, so it is filled white before drawing.
