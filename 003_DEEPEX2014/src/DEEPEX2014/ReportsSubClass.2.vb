@@ -23,7 +23,7 @@ Partial Module Reports
 				Dim fName As String = MyProjectFilename
 				' Long paths are shortened to the first 5 characters, "..", and the last 60, so a
 				' 100-character name becomes 67 characters (5 + 2 + 60).
-				If fName.Length > 60 Then fName = MyProjectFilename.Substring(0, 5) & ".." & MyProjectFilename.Substring(fName.Length - 60)
+				If fName.Length > 67 Then fName = MyProjectFilename.Substring(0, 5) & ".." & MyProjectFilename.Substring(fName.Length - 60)
 				Dim myDS As MOD_DesignSectionClass.DesignSection = Project3D.DesignSections(dsIndex)
 				' One bitmap is reused for every image in this method, and each capture draws over
 				' the previous one.
