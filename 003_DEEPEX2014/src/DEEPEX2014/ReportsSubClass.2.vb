@@ -25,8 +25,8 @@ Partial Module Reports
 				' 100-character name becomes 67 characters (5 + 2 + 60).
 				If fName.Length > 67 Then fName = MyProjectFilename.Substring(0, 5) & ".." & MyProjectFilename.Substring(fName.Length - 60)
 				Dim myDS As MOD_DesignSectionClass.DesignSection = Project3D.DesignSections(dsIndex)
-				' One bitmap is reused for every image in this method, and each capture draws over
-				' the previous one.
+				' Each capture gets a bitmap of this size of its own, because the report keeps every
+				' image it is handed.
 				Dim pg As New Bitmap(620, 725)
 				Dim i As Integer, j As Integer, sb As String
 				Dim numGraphs As Integer
@@ -142,6 +142,7 @@ Partial Module Reports
 								b.graph.GraphControl.Invalidate()
 								b.graph.GraphControl.Refresh()
 								b.graph.GraphControl.Update()
+								pg = New Bitmap(620, 725)
 								b.graph.GraphControl.DrawToBitmap(pg, New Rectangle(0, 0, b.graph.GraphControl.Width, b.graph.GraphControl.Height))
 								' aggiunge la cornice d'invidivuazione all'imagine
 								Dim gr As Graphics = Graphics.FromImage(pg)
@@ -224,6 +225,7 @@ Partial Module Reports
 										b.graph.GraphControl.Invalidate()
 										b.graph.GraphControl.Refresh()
 										b.graph.GraphControl.Update()
+										pg = New Bitmap(620, 725)
 										b.graph.GraphControl.DrawToBitmap(pg, New Rectangle(0, 0, b.graph.GraphControl.Width, b.graph.GraphControl.Height))
 										' aggiunge la cornice d'invidivuazione all'imagine
 										gr = Graphics.FromImage(pg)
