@@ -45,12 +45,16 @@ Partial Module Reports
 
             'any line with damage ratios?
             If myIndex Is Nothing Then Return Nothing
-            ' The index list only decides whether a table is produced. An empty or missing list
-            ' returns Nothing, the same as having no results at all.
+            ' An empty or missing index list returns Nothing, the same as having no results at
+            ' all. Otherwise the table holds the lines of the list, most critical first.
             If myIndex.Count = 0 Then Return Nothing
 
             'generate tables
-            OUT = LineResults3d.GenerateTableWithMaxDamageCostsList(myLineResults, P3.GeneralInfo)
+            Dim critical As New List(Of LineResults3d)
+            For Each k In myIndex
+                critical.Add(myLineResults(k))
+            Next
+            OUT = LineResults3d.GenerateTableWithMaxDamageCostsList(critical, P3.GeneralInfo)
 
             'return 
             Return OUT
