@@ -363,8 +363,9 @@ Partial Public Class SoilData
     End Sub
 
     ''' <summary>
-    ''' The weight slider holds integers. Under unit systems 2 and 5 it stores gt times 10 to keep
-    ''' one decimal, so gt 1.9 becomes 19, as TRC_Gt_Scroll reads it.
+    ''' The weight slider holds integers. Under unit systems 2 and up (their slider ranges are set in
+    ''' tenths by UpdateSoilUnits) it stores gt times 10 to keep one decimal, so gt 1.9 becomes 19,
+    ''' as TRC_Gt_Scroll reads it.
     ''' </summary>
     Private Sub Soil_ToTrackbars(ByRef MySL As Soil, ByRef MyU As Integer)
         TRC_Su.Value = MySL.Su
@@ -373,13 +374,7 @@ Partial Public Class SoilData
         Select Case MyU
             Case 1
                 TRC_Gt.Value = MySL.gt
-            Case 2
-                TRC_Gt.Value = MySL.gt * 10
-            Case 3
-                TRC_Gt.Value = MySL.gt
-            Case 4
-                TRC_Gt.Value = MySL.gt
-            Case 5
+            Case Else
                 TRC_Gt.Value = MySL.gt * 10
         End Select
     End Sub
@@ -390,18 +385,12 @@ Partial Public Class SoilData
         UC = 1
 
         Try
-            ' Unit systems 2 and 5 read the slider as tenths, so 185 gives 18.5. The other systems
-            ' read it directly.
+            ' Unit systems 2 and up read the slider as tenths, so 185 gives 18.5. System 1 reads it
+            ' directly.
             Select Case MOD_3D_Project.Project3D.DesignSections(0).ProjectInfo.UnitSystem
                 Case 1
                     UC = 1
-                Case 2
-                    UC = 10
-                Case 3
-                    UC = 1
-                Case 4
-                    UC = 1
-                Case 5
+                Case Else
                     UC = 10
             End Select
             I = SoilList1.SelectedIndex + 1
