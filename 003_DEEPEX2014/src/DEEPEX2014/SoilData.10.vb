@@ -204,7 +204,7 @@ Partial Public Class SoilData
         End Try
 
         Try
-            Bond = TXT_Bond.Text
+            If IsNumeric(TXT_Bond.Text) Then Bond = TXT_Bond.Text
 
             Dim ESTform As ESTform_TiebackBond
 
