@@ -1,0 +1,88 @@
+Imports System.Reflection
+Imports DEEPEX2014
+
+''' <summary>
+''' Mends of issue 86, group d: ground water heads of the flow net, the clone boreholes of a planar
+''' stratigraphy and the soil form's unit-weight slider.
+''' </summary>
+Public Class Mends86DTests
+    Private Const BF As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
+
+    Private Shared Function Grid(ByVal nx As Integer, ByVal ny As Integer) As MODwater.GroundWaterPoint(,)
+        Dim Pw(nx, ny) As MODwater.GroundWaterPoint
+        For i = 0 To nx
+            For j = 0 To ny
+                Pw(i, j).X = i : Pw(i, j).Y = -j : Pw(i, j).kx = 1 : Pw(i, j).ky = 1
+            Next
+        Next
+        Return Pw
+    End Function
+
+    <Fact>
+    Public Sub FarRightHeadsStartAfterAWideInactiveRightWall()
+        ' right wall columns 5 to 8, inactive: the ground between the walls (3 to 8) takes the left
+        ' excavation level -2, only column 9 the right one, -5
+        Dim Pw = Grid(10, 3)
+        Dim NyA(10) As Integer
+        Dim GWT As New MODwater.GroundWaterStageData With {.Z = 0, .Zexc = -2}
+        Dim GWTR As New MODwater.GroundWaterStageData With {.Z = 0, .Zexc = -5}
+        MODwater.Set_FullFlowNodes_2WALLS(0, Pw, GWT, GWTR, NyA, 1, 2, 1, 5, 8, 1, False, False)
+        Assert.Equal({-2.0, -2.0, -5.0}, {Pw(7, 1).H, Pw(8, 1).H, Pw(9, 1).H})
+    End Sub
+
+    <Fact>
+    Public Sub ConstantHeadFixesTheRightEdgeDownToTheLastRow()
+        ' static surface, left level 0 above right level -1, ConstantHead: the whole right edge
+        ' below row 0 holds the fixed head -1, its last node too
+        Dim Pw = Grid(3, 3)
+        Dim GWT As New MODwater.GroundWaterStageData With {.Z = 0, .Zexc = -1, .ConstantHead = True}
+        Dim MyW As New MOD_WallResults.WallResults
+        Dim ST As New MOD_StageClass.Stage
+        Dim GW As New MODwater.GroundWater
+        MODwater.Set_DefaultFlowBoundaries(0, MyW, ST, Pw, GWT, 1, 2, 1, False, GW)
+        Assert.True(Pw(3, 3).DefinedHead)
+        Assert.False(Pw(3, 3).ClosedFlow)
+        Assert.Equal(-1.0, Pw(3, 3).H)
+    End Sub
+
+    <Fact>
+    Public Sub CloneBoreholesOfThreeStayInsideTheBox()
+        ' box 0..100 both ways; boreholes 1 (20, 40) and 2 (90, 50): the nearest side is x = 100
+        ' from borehole 2 (2.5 after the quarter), so the clones shift 2.5 in x
+        Dim P As New MOD_3D_Project.Project3D_Deep
+        P.FEM3D_modelproperties.Xmin = 0 : P.FEM3D_modelproperties.Xmax = 100
+        P.FEM3D_modelproperties.Ymin = 0 : P.FEM3D_modelproperties.Ymax = 100
+        Dim B As New List(Of MOD_BoringClass.Boring)
+        For Each xy In {New Double() {50, 50}, New Double() {20, 40}, New Double() {90, 50}}
+            B.Add(New MOD_BoringClass.Boring With {.X = xy(0), .Y = xy(1)})
+        Next
+        Dim G As New geologicalModel3D(P, B, 1, 0)
+        Dim Out As List(Of MOD_BoringClass.Boring) = GetType(geologicalModel3D).GetField("Boreholes", BF).GetValue(G)
+        Assert.Equal(5, Out.Count)
+        Assert.Equal({22.5, 92.5, 17.5, 87.5}, Out.Skip(1).Select(Function(o) Math.Round(o.X, 9)))
+    End Sub
+
+    <Fact>
+    Public Sub UnitWeightSliderKeepsTheWeightInKilogramUnits()
+        ' unit system 5 (kg/m3): the slider runs in tenths (17335..23454), so 1835 shows as 18350
+        ' and a scroll that leaves it there keeps 1835
+        Dim setup As New FormHandlersTests
+        Dim P = MOD_3D_Project.Project3D
+        P.DesignSections(0).MyInfo.UnitSystem = 5
+        P.DesignSections(0).ProjectInfo.UnitSystem = 5
+        P.Soils(1).gt = 1835
+        Dim closer = FormHandlersTests.CloseMessageBoxes()
+        Dim f As New SoilData(0, 1, False)
+        f.Show()
+        Try
+            Dim trc As TrackBar = FormHandlersTests.M(f, "TRC_Gt")
+            Assert.Equal(18350, trc.Value)
+            GetType(SoilData).GetMethod("TRC_Gt_Scroll", BF).Invoke(f, {trc, EventArgs.Empty})
+            Assert.Equal(1835.0, CDbl(FormHandlersTests.M(f, "MySoils")(1).gt))
+        Finally
+            f.Close()
+            f.Dispose()
+            closer.Dispose()
+        End Try
+    End Sub
+End Class
