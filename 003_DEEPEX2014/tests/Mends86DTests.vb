@@ -83,6 +83,33 @@ Public Class Mends86DTests
             f.Close()
             f.Dispose()
             closer.Dispose()
+            ' a new project in the start's units again for the tests that follow
+            setup = New FormHandlersTests
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub NsptSliderKeepsThePeakAndConstantVolumeAngles()
+        ' a sand with peak 38 and constant-volume 32 degrees: moving the Nspt slider with no
+        ' estimate ticked leaves both angles where they are (not swapped)
+        Dim setup As New FormHandlersTests
+        Dim closer = FormHandlersTests.CloseMessageBoxes()
+        Dim f As New SoilData(0, 1, False)
+        f.Show()
+        Try
+            Dim S = FormHandlersTests.M(f, "MySoils")(1)
+            FormHandlersTests.M(f, "CBX_SoilType").SelectedIndex = 0
+            For Each c In {"CHK_TRFR", "CHK_TRC", "CHK_TRSU", "CHK_TRE", "CHK_TRG"}
+                FormHandlersTests.M(f, c).Checked = False
+            Next
+            FormHandlersTests.M(f, "TXT_FRpeak").Text = "38"
+            FormHandlersTests.M(f, "TXT_FRcv").Text = "32"
+            GetType(SoilData).GetMethod("TRC_Nspt_Scroll", BF).Invoke(f, {FormHandlersTests.M(f, "TRC_Nspt"), EventArgs.Empty})
+            Assert.Equal({38.0, 32.0}, {CDbl(S.FRpeak), CDbl(S.FRcv)})
+        Finally
+            f.Close()
+            f.Dispose()
+            closer.Dispose()
         End Try
     End Sub
 End Class
