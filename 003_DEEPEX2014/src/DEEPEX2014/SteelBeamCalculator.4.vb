@@ -179,12 +179,12 @@ Partial Module MOD_SteelBeamCalculator
             ReDim MyEqTOp(0), MyEqTOPhead(0), MyEqTOPtail(0), MyEqTOPpre(0)
             ReDim MyEqBOTTOMhead(0), MyEqBOTTOM(0), MyEqBOTTOMTail(0), MyEqBOTTOMpre(0)
             MyEqTOp(0) = Math.Round(Mxx, MyI.RoundM) & MyI.UnitM
-            MyEqBOTTOM(0) = Math.Round(Mxx, 3)
+            MyEqBOTTOM(0) = Math.Round(Mdz, MyI.RoundM) & MyI.UnitM
             RAT(1) = MyCalc.Return_FractionGeneric("+", "", MyEqTOPpre, MyEqTOp, MyEqTOPhead, MyEqTOPtail, MyEqBOTTOMpre, MyEqBOTTOM, MyEqBOTTOMhead, MyEqBOTTOMTail)
 
             MyEqTOp(0) = Math.Round(Myy, MyI.RoundM) & MyI.UnitM
             ReDim MyEqBOTTOMhead(0), MyEqBOTTOM(0), MyEqBOTTOMTail(0), MyEqBOTTOMpre(0)
-            MyEqBOTTOM(0) = Math.Round(Mdz, 3) & MyI.UnitM
+            MyEqBOTTOM(0) = Math.Round(Mdy, MyI.RoundM) & MyI.UnitM
             RAT(2) = MyCalc.Return_FractionGeneric("+", "", MyEqTOPpre, MyEqTOp, MyEqTOPhead, MyEqTOPtail, MyEqBOTTOMpre, MyEqBOTTOM, MyEqBOTTOMhead, MyEqBOTTOMTail)
             'Make RAT output
             MyCalc.Add_GenericEquations("RAT", "1", RAT, Math.Round(Pn, 3), " conservative check")
@@ -277,7 +277,7 @@ L0:
                 ' uses Kz and CmX.
                 MxDES = (1 - Math.Abs(Ned) / nrbzm - 0.6 * Ky * CmY * Math.Abs(Myy) / Mdy) * Mdz / (Kz * CmX)
                 MxDES = Math.Max(MxDES, 0)
-                MyDES = (1 - Math.Abs(Ned) / nrbzm - CmX * Kz * Math.Abs(Mxx) / Mdz) * Mdy / (Ky * CmY)
+                MyDES = (1 - Math.Abs(Ned) / nrbzm - CmX * Kz * Math.Abs(Mxx) / Mdz) * Mdy / (0.6 * Ky * CmY)
                 MyDES = Math.Max(MyDES, 0)
                 FCAPdes = (1 - 0.6 * Ky * CmY * Math.Abs(Myy) / Mdy - Kz * CmX * Math.Abs(Mxx) / Mdz) * nrbzm
                 FCAPdes = Math.Max(FCAPdes, 0)
