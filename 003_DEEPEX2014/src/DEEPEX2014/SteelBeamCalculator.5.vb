@@ -166,6 +166,7 @@ Partial Module MOD_SteelBeamCalculator
             Dim fnyy As Double = AREMA_2021_Fb2(MyS, MyB, MyI, MyXML, bFa, MyL.Myy)
             MyB.MaY = fnyy * MyS.Syy / 12
             strResult &= "Nominal Bending Cap. Mny= " & Math.Round(MyB.MaY, 2) & " k-ft, Eq. " & C9322 & vbNewLine
+            MnxOverOm = MyB.MaX : MnyOverOm = MyB.MaY
             MyXML.Add_TwoParameterMultiply("M", "rx", "F", "b1", "S", "xx", Math.Round(MyB.MaX, 3), "k-ft", Fbyk, Math.Round(MnxOverOm, 3) & "k-ft")
             MyXML.Add_TwoParameterMultiply("M", "ry", "F", "b2", "S", "yy", Math.Round(MyB.MaY, 3), "k-ft", Fbyk, Math.Round(MnyOverOm, 3) & "k-ft")
             '*******************************************************************
