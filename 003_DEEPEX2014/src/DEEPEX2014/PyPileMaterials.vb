@@ -79,7 +79,7 @@ Public Class SteelHollowSquare
         End If
         If Dexternal > 0 Then
             InputCirPatch(steelid, 15, 3, 0, 0, Dexternal / 2 - hexternal, Dexternal / 2)
-            GJ = GJ + Es / 1.6 * (Math.PI * Dexternal ^ 4 / 64 - Math.PI * (Dexternal - hexternal) ^ 4 / 64)
+            GJ = GJ + Es / 1.6 * (Math.PI * Dexternal ^ 4 / 64 - Math.PI * (Dexternal - 2 * hexternal) ^ 4 / 64)
         End If
     End Sub
     Overrides Sub SectionRecorder(id)
