@@ -357,13 +357,14 @@ Partial Public Class Tunnel_Wizard
                 'theta b
                 Dim ThetaB As Double
                 ThetaB = rBoltRadius * getThetaOverall(FW / 2, rBoltRadius - IH, 0.0, rBoltRadius, rBoltRadius, 0.0)
+                DELTA_IB = Theta / Math.Max(TXT_SEM_Nrb.Text - 1, 1.0) * 2
             Else
                 ' Share of the wall height above the bolt depth; e.g. FH=4, IH=3, db=5 gives 0.5.
                 Dim ZO_abnormalized As Double = (FH + IH - db) / FH
                 Dim DELTA_B As Double
                 ' Slant length of one straight sidewall.
                 DELTA_B = Math.Sqrt(((FW / 2) - (IW / 2)) ^ 2 + FH ^ 2)
-                DELTA_IB = ((DELTA_B * (1 - ZO_abnormalized)) + Theta) / (TXT_SEM_Nrb.Text - 1) * 2
+                DELTA_IB = ((DELTA_B * (1 - ZO_abnormalized)) + Theta) / Math.Max(TXT_SEM_Nrb.Text - 1, 1.0) * 2
                 ' DeltaX and DeltaZ split LRB along the wall direction. The outer end uses
                 ' (DeltaZ, -DeltaX), which is the wall normal, so wall bolts stand perpendicular
                 ' to the wall.
