@@ -122,7 +122,7 @@ Partial Public Class Tunnel_Wizard
             Dim rr1 As Double = getxFromY(h0 / 2 - hrb, skinradius, 0, h0 / 2 - skinradius)
             Dim rh As Double = skinradius - hrb
             Dim RNAB As Double = getThetaOverall(rr1, rh, 0, skinradius, skinradius, 0)
-            Dim NFI As Double = 2 * RNAB * skinradius / (TXT_SEM_Nrb.Text - 1)
+            Dim NFI As Double = 2 * RNAB * skinradius / Math.Max(TXT_SEM_Nrb.Text - 1, 1.0)
             Dim rM As Double = skinradius - hrb
             Dim Xx As Double = getPhiAtPoint(rr1, rM, skinradius)
             ' A single bolt goes to the crown, as in addAllRockbolts.
@@ -139,7 +139,9 @@ Partial Public Class Tunnel_Wizard
                 ' centre sits at h0/2 - skinradius.
                 Yn1 = Yn1 + h0 / 2 - skinradius
                 Yn2 = Yn2 + h0 / 2 - skinradius
-                graphicssketch.drawline(New Pen(Brushes.Black, 0.3), xN1, xN2, Yn1, Yn2, scale, scale)
+                Using rbPen As New Pen(Brushes.Black, 0.3)
+                    graphicssketch.drawline(rbPen, xN1, xN2, Yn1, Yn2, scale, scale)
+                End Using
             Next
         Else
             'For normal invert
@@ -152,8 +154,8 @@ Partial Public Class Tunnel_Wizard
                 Dim ar1 As Double = (Hb + H - hrb) / Hb
                 Dim LL1 As Double = Math.Sqrt((Wb / 2 - W / 2) ^ 2 + Hb ^ 2)
                 ' Nrb bolts share both sides' bolted wall plus crown arc with Nrb-1 gaps, e.g.
-                ' bolted wall 1, Beta 6, Nrb 8 gives (1+6)/7*2 = 2. Nrb must be at least 2.
-                DL1 = (LL1 * (1 - ar1) + Beta) / (TXT_SEM_Nrb.Text - 1) * 2
+                ' bolted wall 1, Beta 6, Nrb 8 gives (1+6)/7*2 = 2. Nrb 1 counts as one gap.
+                DL1 = (LL1 * (1 - ar1) + Beta) / Math.Max(TXT_SEM_Nrb.Text - 1, 1.0) * 2
                 Dim dxrb As Double = Lrb * (Wb / 2 - W / 2) / Math.Sqrt((Hb ^ 2 + (Wb / 2 - W / 2) ^ 2))
                 Dim dyrb As Double = Lrb * (Hb) / Math.Sqrt((Hb ^ 2 + (Wb / 2 - W / 2) ^ 2))
                 Dim m1 As Integer = Math.Floor((1 - ar1) * LL1 / DL1)
@@ -193,10 +195,12 @@ Partial Public Class Tunnel_Wizard
                 getPointAtPhi(xm, ym, skinradius + Lrb, thtb1 + i * DL1 / skinradius)
                 y1 = y1 + h0 / 2 - skinradius
                 ym = ym + h0 / 2 - skinradius
-                graphicssketch.drawline(New Pen(Brushes.Black, 0.3), xx, xm, y1, ym, scale, scale)
-                xx = -xx
-                xm = -xm
-                graphicssketch.drawline(New Pen(Brushes.Black, 0.3), xx, xm, y1, ym, scale, scale)
+                Using rbPen As New Pen(Brushes.Black, 0.3)
+                    graphicssketch.drawline(rbPen, xx, xm, y1, ym, scale, scale)
+                    xx = -xx
+                    xm = -xm
+                    graphicssketch.drawline(rbPen, xx, xm, y1, ym, scale, scale)
+                End Using
             Next i
         End If
     End Sub
