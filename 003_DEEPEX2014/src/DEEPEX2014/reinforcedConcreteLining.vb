@@ -682,6 +682,7 @@ Friend Class reinforcedConcreteLining
         Dim Scale As Double = Math.Min(0.8 * illustration.Width / rib.BM.D, 0.8 * illustration.Height / rib.BM.D)
         Me.sectionGraphics.drawSteelBeam(rib, System.Drawing.Brushes.Red, System.Drawing.Pens.Black, Scale, Scale, 0, 0)
         Me.sectionGraphics.RenderInPicture(graphics)
+        bg.Dispose()
     End Sub
     Function getSprayinNodes()
         ' The sprayed face is a cubic in t, the distance from the midpoint between two supports: x
