@@ -294,6 +294,8 @@ Public Class classPolygonSlice
         'fill it
         surf.FillPath(brush1, GPath)
         GRPD.AddPath(GPath, True)
+        DirectCast(brush1, Brush).Dispose()
+        GPath.Dispose()
 
 
     End Sub
