@@ -11,7 +11,7 @@ Partial Module MODgraphs
     Public Sub Draw_NewSinglePointGraph_WithMaxAboveI(ByRef g As System.Drawing.Graphics, ByVal MyN As Integer, ByRef VAL(,) As Double, ByRef Yval() As Double, ByRef DIV As Double, ByRef MyG As GraphSetting, ByRef MyDS As DataSeriesSettings, ByRef SCLDraw As Double, ByRef Xplot As Double, ByVal Xo As Double, ByVal Yo As Double, ByRef Show_MinMaxB As Boolean, ByRef UnitS As String, ByRef Type As Integer, ByRef MyFillBrush As System.Drawing.Brush, ByRef TurnValuesToPositive As Boolean, ByRef MyGS As GraphSetting, ByRef iRound As Integer, ByRef MyFont As Font, ByRef IcheckAbove As Integer)
         Dim MyMaxN As Integer
         Dim I As Integer
-        Dim MyPen As New System.Drawing.Pen(Drawing.Color.Black)
+        Dim MyPen As System.Drawing.Pen
 
         MyPen = MyDS.MyPen
         Dim MyX1, MyX2, MyY1, MyY2, Xc As Integer
@@ -151,6 +151,7 @@ Partial Module MODgraphs
                         ' Assigning the path shares the same object, so the closing edges are
                         ' appended to APath itself, and only the filled shape is drawn, without
                         ' the curve outline.
+                        FillPath.Dispose()
                         FillPath = APath
                         ' x0 and y0 still hold the last curve point from the loop above. The fill
                         ' closes from there to the axis at the last depth, then runs up the axis
@@ -309,8 +310,8 @@ Partial Module MODgraphs
                         y1 = Yo + (MyG.Ymax - Yval(TempIndexMaxX)) * ScaleY
                         x1 = Xc + VAL(TempIndexMaxX, MyN) / DIV * SCLDraw
 
-                        If VAL(MyIndexMaxX, MyN) > 0 Then
-                            If MyIndexMaxX = 0 Then
+                        If VAL(TempIndexMaxX, MyN) > 0 Then
+                            If TempIndexMaxX = 0 Then
                                 y1 = y1 - 7
                             End If
 
@@ -376,6 +377,12 @@ Partial Module MODgraphs
             End Try
         End If
 
+        MySolidBrushFill.Dispose()
+        MySolidBrushWriteValue.Dispose()
+        APen.Dispose()
+        APath.Dispose()
+        FillPath.Dispose()
+        MarkPath.Dispose()
     End Sub
 
     ''' <summary>
@@ -496,6 +503,8 @@ Partial Module MODgraphs
             myGP.Transform(myMatr)
             ' The glyphs are outlined with a pen in the brush colour, not filled.
             g.DrawPath(AddPen, myGP)
+            AddPen.Dispose()
+            myMatr.Dispose()
         Else
             MyXnew = MyX - MySize * 0.5
             ' Cos is +1 at 0 degrees and -1 at 180, so the half-height offset moves the text up at
@@ -504,7 +513,7 @@ Partial Module MODgraphs
             g.DrawString(MyText, MyFont, MyBrush, MyXnew, MyYNew)
         End If
 
-
+        myGP.Dispose()
     End Sub
 
     Public Sub RotateString(ByRef g As System.Drawing.Graphics, Text As String, angle As Integer, x As Integer, y As Integer, ByRef MyFont As Font)
@@ -525,6 +534,8 @@ Partial Module MODgraphs
         Else
             g.DrawString(Text, MyFont, MyBrush, x, y)
         End If
+        MyBrush.Dispose()
+        rotateMatrix.Dispose()
     End Sub
 
     Public Sub RotateStringCentered(ByRef g As System.Drawing.Graphics, Text As String, angle As Integer,
@@ -533,10 +544,10 @@ Partial Module MODgraphs
         Dim rotateMatrix As System.Drawing.Drawing2D.Matrix
         rotateMatrix = New System.Drawing.Drawing2D.Matrix
         If TurnUpRight = True Then
-            ' Angles strictly between 90 and 260 are turned by 180 so the text does not read
+            ' Angles strictly between 90 and 270 are turned by 180 so the text does not read
             ' upside down; for example, 135 becomes 315. angle is passed by value, so the caller's
             ' angle is unchanged.
-            If angle > 90 And angle < 260 Then
+            If angle > 90 And angle < 270 Then
                 angle = angle + 180
             End If
         End If
@@ -551,6 +562,8 @@ Partial Module MODgraphs
         Else
             DrawCenterTextAt(g, Text, MyFont, MyBrush, x, y)
         End If
+        MyBrush.Dispose()
+        rotateMatrix.Dispose()
     End Sub
 
 
