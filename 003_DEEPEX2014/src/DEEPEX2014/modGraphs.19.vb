@@ -13,7 +13,7 @@ Partial Module MODgraphs
     Public Sub Draw_NewDoublePointGraph(ByRef g As Graphics, ByVal MyN As Integer, ByRef VAL1(,) As Double, ByRef VAL2(,) As Double, ByRef Yval() As Double, ByRef DIV As Double, ByRef MyG As GraphSetting, ByRef MyDS As DataSeriesSettings, ByRef SCLDraw As Double, ByRef Xplot As Double, ByVal Xo As Double, ByVal Yo As Double, ByRef Show_MinMaxB As Boolean, ByRef UnitS As String, ByRef Type As Integer, ByRef MyFillBrush As Brush, ByRef TurnValuesToPositive As Boolean, ByRef MyGS As GraphSetting, ByRef iRound As Integer, ByRef MyFont As Font)
 
         Dim i, ii, ii2 As Integer
-        Dim MyPen As New Pen(Color.Black)
+        Dim MyPen As Pen
         MyPen = MyDS.MyPen
         Dim X1, X2, Y1, Y2, YP, XP1, XP2 As Integer
         Dim MyBrush As New SolidBrush(Color.Black)
@@ -46,8 +46,8 @@ Partial Module MODgraphs
                 MaxP = 0
                 ' Extremes start at 0, so MaxP stays 0 when no value is positive, and MinP stays 0
                 ' when none is negative. The labels below check the sign before drawing. Both
-                ' series are searched, so MaxP or MinP may mark a depth where the extreme came
-                ' from VAL2, while the labels read VAL1 there.
+                ' series are searched, and the labels show the extreme MaxV or MinV at MaxP or
+                ' MinP, from whichever series held it.
                 For i = 0 To ii
                     If VAL1(i, MyN) > MaxV Then
                         MaxV = VAL1(i, MyN)
@@ -139,6 +139,7 @@ Partial Module MODgraphs
                     Case 1 ' Area_bottom
                         ' Area2 becomes the same object as Area1, so the closing lines are added
                         ' to Area1 too. Area1 is not drawn again in this style.
+                        Area2.Dispose()
                         Area2 = Area1
                         i = ii
                         Y2 = Yo + (MyG.Ymax - Yval(i)) * ScaleY
@@ -229,28 +230,28 @@ Partial Module MODgraphs
                 If Show_MinMaxB Then
                     S1 = UnitS
                     Y2 = Yo + (MyG.Ymax - Yval(MinP)) * ScaleY
-                    X2 = XP1 + VAL1(MinP, MyN) / DIV * SCLDraw
-                    If VAL1(MinP, MyN) < 0 Then
-                        S2 = CStr(Math.Round(VAL1(MinP, MyN) / DIV, iRound)) & " " & S1
+                    X2 = XP1 + MinV * SCLDraw
+                    If MinV < 0 Then
+                        S2 = CStr(Math.Round(MinV, iRound)) & " " & S1
                         ' At the first depth the label is raised a further 7 px.
                         If MinP = 0 Then Y2 = Y2 - 7
-                        If TurnValuesToPositive Then S2 = CStr(Math.Abs(Math.Round(VAL1(MinP, MyN) / DIV, iRound))) & " " & S1
+                        If TurnValuesToPositive Then S2 = CStr(Math.Abs(Math.Round(MinV, iRound))) & " " & S1
                         Y = g.MeasureString(S2, MyFont).Width
                         g.DrawString(S2, MyFont, MySBrush2, X2 - 5 - Y, Y2 - 7)
                     End If
 
                     Y2 = Yo + (MyG.Ymax - Yval(MaxP)) * ScaleY
-                    X2 = XP1 + VAL1(MaxP, MyN) / DIV * SCLDraw
-                    If VAL1(MaxP, MyN) > 0 Then
+                    X2 = XP1 + MaxV * SCLDraw
+                    If MaxV > 0 Then
                         If MaxP = 0 Then Y2 = Y2 - 7
                         ' Positive values plot to the right when SCLDraw ≥ 0, so the text starts
                         ' 10 px right of the point. With a mirrored scale it is right-aligned on
                         ' the left instead. The value is already positive, so TurnValuesToPositive
                         ' is not applied.
                         If SCLDraw >= 0 Then
-                            g.DrawString(CStr(Math.Round(VAL1(MaxP, MyN) / DIV, iRound)) & " " & S1, MyFont, MySBrush2, X2 + 10, Y2 - 7)
+                            g.DrawString(CStr(Math.Round(MaxV, iRound)) & " " & S1, MyFont, MySBrush2, X2 + 10, Y2 - 7)
                         Else
-                            S2 = CStr(Math.Round(VAL1(MaxP, MyN) / DIV, iRound)) & " " & S1
+                            S2 = CStr(Math.Round(MaxV, iRound)) & " " & S1
                             Y = g.MeasureString(S2, MyFont).Width
                             g.DrawString(S2, MyFont, MySBrush2, X2 - 5 - Y, Y2 - 7)
                         End If
@@ -295,6 +296,12 @@ Partial Module MODgraphs
             End Try
         End If
 
+        MyPenSeries.Dispose()
+        MyBrush.Dispose()
+        MySBrush2.Dispose()
+        Area1.Dispose()
+        Area2.Dispose()
+        Area3.Dispose()
     End Sub
 
     ''' <summary>
@@ -304,7 +311,7 @@ Partial Module MODgraphs
     ''' </summary>
     Public Sub Draw_NewSinglePointGraph(ByRef g As Graphics, ByVal MyN As Integer, ByRef VAL(,) As Double, ByRef Yval() As Double, ByRef DIV As Double, ByRef MyG As GraphSetting, ByRef MyDS As DataSeriesSettings, ByRef SCLDraw As Double, ByRef Xplot As Double, ByVal Xo As Double, ByVal Yo As Double, ByRef Show_MinMaxB As Boolean, ByRef UnitS As String, ByRef Type As Integer, ByRef MyFillBrush As Brush, ByRef TurnValuesToPositive As Boolean, ByRef MyGS As GraphSetting, ByRef iRound As Integer, ByRef VALminR(,) As Double, ByRef VALmaxR(,) As Double, ByRef MyFont As Font, ByRef ShowOnlyNegativePositiveChangesB As Boolean, DoNotInclude(,) As Boolean)
         Dim i, ii, ii2 As Integer
-        Dim MyPen As New Pen(Color.Black)
+        Dim MyPen As Pen
         MyPen = MyDS.MyPen
         Dim X1, X2, Y1, Y2, YP, XP1 As Integer
         Dim MyBrush As New SolidBrush(Color.Black)
@@ -407,6 +414,7 @@ Partial Module MODgraphs
 
                     Case 1 ' Area_bottom
 
+                        Area2.Dispose()
                         Area2 = Area1
                         i = ii
                         Y2 = Yo + (MyG.Ymax - Yval(i)) * ScaleY
@@ -490,6 +498,7 @@ Partial Module MODgraphs
                             g.FillPath(ColorScale, Area3)
 
                         Next
+                        ColorScale.Dispose()
 
                 End Select
 
@@ -589,6 +598,12 @@ Partial Module MODgraphs
 
             End Try
         End If
+        MyPenSeries.Dispose()
+        MyBrush.Dispose()
+        MySBrush2.Dispose()
+        Area1.Dispose()
+        Area2.Dispose()
+        Area3.Dispose()
     End Sub
 
 End Module
