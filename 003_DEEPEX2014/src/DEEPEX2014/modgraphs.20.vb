@@ -391,7 +391,7 @@ Partial Module MODgraphs
     ''' otherwise it is measured from Ymin.
     ''' </summary>
     Public Sub Draw_NewSingleMarker(ByRef g As System.Drawing.Graphics, ByRef VAL As Double, ByRef Yval As Double, ByRef DIV As Double, ByRef MyG As GraphSetting, ByRef MyDS As DataSeriesSettings, ByRef SCLDraw As Double, ByVal Xplot As Double, ByVal Xo As Double, ByVal Yo As Double, ByRef Show_MinMaxB As Boolean, ByRef UnitS As String, ByRef Type As Integer, ByRef UnitY As String, ByRef MyGS As GraphSetting, ByRef iRound As Integer, ByRef MyFont As Font, ByRef ShowVAL As Boolean, ByRef AddText As String)
-        Dim MyPen As New System.Drawing.Pen(Drawing.Color.Black)
+        Dim MyPen As System.Drawing.Pen
         MyPen = MyDS.MyPen
         ' MyPen refers to the series pen itself, so this minimum width of 1 stays on MyDS.MyPen
         ' for later drawing.
@@ -456,6 +456,9 @@ Partial Module MODgraphs
             End Try
         End If
 
+        MySolidBrushFill.Dispose()
+        MySolidBrushWriteValue.Dispose()
+        APen.Dispose()
     End Sub
 
 
@@ -628,6 +631,7 @@ Partial Module MODgraphs
         If MyPen Is Nothing = False Then
             g.DrawPath(MyPen, GP)
         End If
+        GP.Dispose()
 
     End Sub
 
