@@ -72,7 +72,11 @@ Partial Public Class SoilData
             End If
         Catch
         End Try
-        TRC_Gt.Text = MySoils(nSoilList).gt
+        Try
+            ' The slider holds tenths of gt except under unit system 1, as Soil_ToTrackbars fills it.
+            TRC_Gt.Value = MySoils(nSoilList).gt * If(Project3D.DesignSections(0).ProjectInfo.UnitSystem = 1, 1, 10)
+        Catch ex As Exception
+        End Try
         Try
             ' Buoyant weight is gt minus the water unit weight of the first stage, rounded to 3
             ' places, for example 20 - 9.81 = 10.19. If there is no section or stage, the label
@@ -140,7 +144,10 @@ Partial Public Class SoilData
             If tb < MySoils(nSoilList).gd Then
                 MySoils(nSoilList).gt = MySoils(nSoilList).gd
                 TXTgt.Text = MySoils(nSoilList).gd
-                TRC_Gt.Text = MySoils(nSoilList).gt
+                Try
+                    TRC_Gt.Value = MySoils(nSoilList).gt * If(Project3D.DesignSections(0).ProjectInfo.UnitSystem = 1, 1, 10)
+                Catch ex As Exception
+                End Try
                 Try
                     LAB_GammaB.Text = Math.Round(MySoils(nSoilList).gt - Project3D.DesignSections(nDesignSection).Staging(0).Water.g, 3)
                 Catch ex As Exception
