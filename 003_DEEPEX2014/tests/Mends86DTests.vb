@@ -89,6 +89,37 @@ Public Class Mends86DTests
     End Sub
 
     <Fact>
+    Public Sub UnitWeightSliderFollowsATypedWeight()
+        ' SI units (slider 170..230 in tenths): gt typed as 20.5 moves the slider to 205; a gd of
+        ' 21 above a gt of 19 raises gt and moves it to 210
+        Dim setup As New FormHandlersTests
+        Dim P = MOD_3D_Project.Project3D
+        P.DesignSections(0).MyInfo.UnitSystem = 2
+        P.DesignSections(0).ProjectInfo.UnitSystem = 2
+        P.Soils(1).gt = 19 : P.Soils(1).gd = 18
+        Dim closer = FormHandlersTests.CloseMessageBoxes()
+        Dim f As New SoilData(0, 1, False)
+        f.Show()
+        Try
+            Dim trc As TrackBar = FormHandlersTests.M(f, "TRC_Gt")
+            Dim gt As TextBox = FormHandlersTests.M(f, "TXTgt"), gd As TextBox = FormHandlersTests.M(f, "TXTgd")
+            gt.Text = "20.5"
+            GetType(SoilData).GetMethod("TXTgt_Validated", BF).Invoke(f, {gt, EventArgs.Empty})
+            Assert.Equal(205, trc.Value)
+            gt.Text = "19" : gd.Text = "21"
+            FormHandlersTests.M(f, "MySoils")(1).gt = 19.0
+            GetType(SoilData).GetMethod("TXTgd_Validated", BF).Invoke(f, {gd, EventArgs.Empty})
+            Assert.Equal(21.0, CDbl(FormHandlersTests.M(f, "MySoils")(1).gt))
+            Assert.Equal(210, trc.Value)
+        Finally
+            f.Close()
+            f.Dispose()
+            closer.Dispose()
+            setup = New FormHandlersTests
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub NsptSliderKeepsThePeakAndConstantVolumeAngles()
         ' a sand with peak 38 and constant-volume 32 degrees: moving the Nspt slider with no
         ' estimate ticked leaves both angles where they are (not swapped)
