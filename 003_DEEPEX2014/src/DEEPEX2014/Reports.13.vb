@@ -18,7 +18,7 @@ Partial Module Reports
                 Dim numStages As Integer = DS.GetNumberOfStages
                 Dim tStr As String
                 tStr = MyProjectFilename
-                If tStr.Length > 60 Then
+                If tStr.Length > 67 Then
                     tStr = MyProjectFilename.Substring(0, 5) & ".." & MyProjectFilename.Substring(tStr.Length - 60)
                 End If
                 Dim nx As Integer

@@ -33,7 +33,7 @@ Partial Module Reports
                 Dim pn As String = MyProjectFilename
                 ' Long project names keep the first 5 and last 60 characters. For example, a
                 ' 100-character name becomes 5 + 2 + 60 = 67 characters.
-                If (pn.Length > 60) Then pn = MyProjectFilename.Substring(0, 5) + ".." + MyProjectFilename.Substring(pn.Length - 60)
+                If (pn.Length > 67) Then pn = MyProjectFilename.Substring(0, 5) + ".." + MyProjectFilename.Substring(pn.Length - 60)
                 Dim W As Integer = 622
                 Dim H As Integer = 745
                 Dim w2 As Integer = 560
@@ -283,7 +283,7 @@ done2:
                 Dim MaxY As Integer
 
                 Dim pn As String = MyProjectFilename
-                If (pn.Length > 60) Then pn = MyProjectFilename.Substring(0, 5) + ".." + MyProjectFilename.Substring(pn.Length - 60)
+                If (pn.Length > 67) Then pn = MyProjectFilename.Substring(0, 5) + ".." + MyProjectFilename.Substring(pn.Length - 60)
                 Dim W As Integer = 700
                 Dim H As Integer = 400
 

@@ -33,7 +33,7 @@ Partial Module Reports
 
                 ' Long paths keep their first 5 and last 60 characters with ".." between, so a
                 ' 100-character path prints as 67 characters.
-                If projectPath.Length > 60 Then
+                If projectPath.Length > 67 Then
                     projectPath = MyProjectFilename.Substring(0, 5) & ".." & MyProjectFilename.Substring(projectPath.Length - 60)
                 End If
 

@@ -30,9 +30,9 @@ Partial Module Reports
             Dim REP = New XtraReportBuilder
             Try
                 Dim FFILENAME As String = MyProjectFilename
-                ' Paths over 60 characters become the first 5 characters, "..", and the last 60.
+                ' Paths over 67 characters become the first 5 characters, "..", and the last 60.
                 ' For example, a 100-character path becomes 67 characters.
-                If FFILENAME.Length > 60 Then FFILENAME = MyProjectFilename.Substring(0, 5) & ".." & MyProjectFilename.Substring(FFILENAME.Length - 60)
+                If FFILENAME.Length > 67 Then FFILENAME = MyProjectFilename.Substring(0, 5) & ".." & MyProjectFilename.Substring(FFILENAME.Length - 60)
                 REP.addLine(16, lstr(200) & wlIndex & ": " & wall.Name, TABLE_TITLE_FONT)
                 '--------------------------------------------------------------------------------
                 'disegna sezione in pianta

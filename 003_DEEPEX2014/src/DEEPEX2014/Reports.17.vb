@@ -115,7 +115,7 @@ Partial Module Reports
             Dim R As New XtraReportBuilder
             Try
                 Dim stn As String = MyProjectFilename
-                If stn.Length > 60 Then stn = MyProjectFilename.Substring(0, 5) + ".." + MyProjectFilename.Substring(stn.Length - 60)
+                If stn.Length > 67 Then stn = MyProjectFilename.Substring(0, 5) + ".." + MyProjectFilename.Substring(stn.Length - 60)
 
                 R.addLine(16, lstr(200) & (wlIndex) & ": " & Rtemp.Name, TABLE_TITLE_FONT)
 

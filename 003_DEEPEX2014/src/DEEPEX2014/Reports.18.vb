@@ -19,7 +19,7 @@ Partial Module Reports
                 Dim pF As String = MyProjectFilename
                 ' Long paths keep the first 5 and last 60 characters, e.g. a 100-character path
                 ' becomes 5 + ".." + 60 = 67 characters.
-                If pF.Length > 60 Then pF = MyProjectFilename.Substring(0, 5) & ".." & MyProjectFilename.Substring(pF.Length - 60)
+                If pF.Length > 67 Then pF = MyProjectFilename.Substring(0, 5) & ".." & MyProjectFilename.Substring(pF.Length - 60)
                 Dim DS As MOD_DesignSectionClass.DesignSection = Project3D.DesignSections(dsIndex)
                 Dim FRM As FRM_Diagrams
 
@@ -206,7 +206,7 @@ Partial Module Reports
             Try
                 Dim R As New Reports.XtraReportBuilder
                 Dim pF As String = MyProjectFilename
-                If pF.Length > 60 Then pF = MyProjectFilename.Substring(0, 5) & ".." & MyProjectFilename.Substring(pF.Length - 60)
+                If pF.Length > 67 Then pF = MyProjectFilename.Substring(0, 5) & ".." & MyProjectFilename.Substring(pF.Length - 60)
                 Dim s As Integer
                 Dim i As Integer
                 Dim DS As MOD_DesignSectionClass.DesignSection = Project3D.DesignSections(dsIndex)
@@ -290,7 +290,7 @@ Partial Module Reports
             Try
                 Dim R As New Reports.XtraReportBuilder
                 Dim pF As String = MyProjectFilename
-                If pF.Length > 60 Then pF = MyProjectFilename.Substring(0, 5) & ".." & MyProjectFilename.Substring(pF.Length - 60)
+                If pF.Length > 67 Then pF = MyProjectFilename.Substring(0, 5) & ".." & MyProjectFilename.Substring(pF.Length - 60)
                 Dim s As Integer
                 Dim i As Integer
                 Dim DS As MOD_DesignSectionClass.DesignSection = Project3D.DesignSections(dsIndex)

@@ -14,7 +14,7 @@ Partial Module Reports
                 Dim repMan As New XtraReportBuilder
                 Dim projName As String = MyProjectFilename
 
-                If projName.Length > 60 Then
+                If projName.Length > 67 Then
                     ' Keeps the first 5 characters, "..", then the last 60, so a 100-character
                     ' path prints as 67 characters. The substrings read MyProjectFilename, which
                     ' still equals projName at this point.

@@ -27,7 +27,7 @@ Partial Module Reports
                 Dim stageDescription As String = MyProjectFilename
                 ' Long names keep the first 5 and the last 60 characters, joined by "..". A
                 ' 100-character name becomes 5 + 2 + 60 = 67 characters.
-                If stageDescription.Length > 60 Then stageDescription = MyProjectFilename.Substring(0, 5) & ".." & MyProjectFilename.Substring(stageDescription.Length - 60)
+                If stageDescription.Length > 67 Then stageDescription = MyProjectFilename.Substring(0, 5) & ".." & MyProjectFilename.Substring(stageDescription.Length - 60)
 
                 XB.addPageBreak()
 

@@ -30,7 +30,7 @@ Partial Module Reports
                 Dim filename As String = ModMain.MyProjectFilename
                 ' Long paths keep the first 5 characters, "..", then the last 60 characters. A
                 ' 100-character name becomes 5 + 2 + 60 = 67 characters.
-                If filename.Length > 60 Then filename = ModMain.MyProjectFilename.Substring(0, 5) & ".." & ModMain.MyProjectFilename.Substring(filename.Length - 60)
+                If filename.Length > 67 Then filename = ModMain.MyProjectFilename.Substring(0, 5) & ".." & ModMain.MyProjectFilename.Substring(filename.Length - 60)
                 Dim DS As DesignSection = Project3D.DesignSections(dsIndex)
 
                 ' One bitmap is reused for every graph, and each draw overwrites it.

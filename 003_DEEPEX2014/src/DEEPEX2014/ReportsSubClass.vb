@@ -28,7 +28,7 @@ Partial Module Reports
                 ' the info box gets at most 67 characters. A 100-character path keeps characters 0
                 ' to 4 and 40 to 99.
                 Dim inputfile As String = MyProjectFilename
-                If (inputfile.Length > 60) Then
+                If (inputfile.Length > 67) Then
                     inputfile = MyProjectFilename.Substring(0, 5) & ".." & MyProjectFilename.Substring(inputfile.Length - 60)
                 End If
 
@@ -334,7 +334,7 @@ Partial Module Reports
                 Dim nStages As Integer = MyDesignSection.GetNumberOfStages()
 
                 Dim inputfile As String = MyProjectFilename
-                If (inputfile.Length > 60) Then
+                If (inputfile.Length > 67) Then
                     inputfile = MyProjectFilename.Substring(0, 5) & ".." & MyProjectFilename.Substring(inputfile.Length - 60)
                 End If
 
