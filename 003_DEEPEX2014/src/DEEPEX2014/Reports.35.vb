@@ -476,8 +476,7 @@ Partial Module Reports
     Public Shared Function FEMstageSketchesWithResults(ByRef dsIndex As Integer, ByRef FEM_RES As List(Of Integer)) As DevExpress.XtraReports.UI.XtraReport
 
         Dim ret As New XtraReportBuilder
-        ' RESULT_VISIBLE is a shared setting changed inside the loop. It is put back at the end of
-        ' a normal run, and also in the catch before it returns.
+        ' RESULT_VISIBLE is a shared setting changed inside the loop. Both returns put it back.
         Dim bRes As Integer = FEMresultPlotter.RESULT_VISIBLE
         Try
 
