@@ -293,7 +293,7 @@ Partial Module Reports
 
             MyS.MySitePlan.DrawMyPlanImage(g, MyS, MyScale, False, 0, 0, False, True, True, False, Nothing, MyS.myPrefs)
             g.Dispose()
-            If MyImage IsNot MyS.MySitePlan.ImageTemp Then MyImage.Dispose()
+            MyImage.Dispose()
             Return bMap
 
         End Function
