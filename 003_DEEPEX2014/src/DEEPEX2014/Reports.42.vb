@@ -256,7 +256,7 @@ Partial Module Reports
                         ' above.
                         Dim unscaledBmp As System.Drawing.Bitmap = aBmp
                         aBmp = ResizeImage(aBmp, myEps, True) '12/14/11
-                        If unscaledBmp IsNot aBmp Then unscaledBmp.Dispose()
+                        unscaledBmp.Dispose()
 
                         rb.addImage(0, aBmp)
                         ' A gap of 6 follows each sketch so that consecutive images do not touch.
@@ -494,7 +494,7 @@ Partial Module Reports
 
                         Dim unscaledBmp As System.Drawing.Bitmap = aBmp
                         aBmp = ResizeImage(aBmp, myEps, True) '12/14/11
-                        If unscaledBmp IsNot aBmp Then unscaledBmp.Dispose()
+                        unscaledBmp.Dispose()
 
                         rb.addImage(0, aBmp)
                         rb.addSpace(6)
