@@ -318,19 +318,19 @@ Partial Module Reports
             Try
                 Dim myimage As New System.Drawing.Bitmap(622, 780)
                 Using gr As Graphics = Graphics.FromImage(myimage)
-                Dim MyfileName As String = MyProjectFilename
-                ' Long paths keep the first 5 and last 60 characters joined by "..". For example,
-                ' a 100 character path becomes 5 + 2 + 60 = 67 characters.
-                If MyfileName.Length > 67 Then
-                    MyfileName = MyProjectFilename.Substring(0, 5) & ".." & MyProjectFilename.Substring(MyfileName.Length - 60)
-                End If
-                ' A new Bitmap starts transparent, so it is filled white before drawing.
-                gr.Clear(Color.White)
-                DrawDeepEX2D.UpdateExcavationStages(Project3D, Project3D.DesignSections(dsIndex), gr, 570, 780, Project3D.DesignSections(dsIndex).MyInfo, Project3D.DesignSections(dsIndex).GlobalXY, stIndex, XoGen, ZoGen - 50, ShowInfoOnSideInReports, ShowAssumptionsOnBottomReports, True, DrawMyResults, dsIndex, 6, 8, 10, False, -1, -1)
-                ' With useInfoRectInSketches, the image is stamped with the stage name, engineer,
-                ' company, shortened file name and today's date. Otherwise the plain drawing is
-                ' added.
-                If useInfoRectInSketches Then myRep.addImage(0, Utils.insertInfoRectangle(myimage, Project3D.DesignSections(dsIndex).Staging(0).S(stIndex).Name, Project3D.GeneralInfo.Engineer, Project3D.GeneralInfo.Company, Utils.infoRectOwner, Utils.infoRectVersion, MyfileName, System.DateTime.Now.ToShortDateString, OptUseBasicInfo)) Else myRep.addImage(0, myimage)
+                    Dim MyfileName As String = MyProjectFilename
+                    ' Long paths keep the first 5 and last 60 characters joined by "..". For
+                    ' example, a 100 character path becomes 5 + 2 + 60 = 67 characters.
+                    If MyfileName.Length > 67 Then
+                        MyfileName = MyProjectFilename.Substring(0, 5) & ".." & MyProjectFilename.Substring(MyfileName.Length - 60)
+                    End If
+                    ' A new Bitmap starts transparent, so it is filled white before drawing.
+                    gr.Clear(Color.White)
+                    DrawDeepEX2D.UpdateExcavationStages(Project3D, Project3D.DesignSections(dsIndex), gr, 570, 780, Project3D.DesignSections(dsIndex).MyInfo, Project3D.DesignSections(dsIndex).GlobalXY, stIndex, XoGen, ZoGen - 50, ShowInfoOnSideInReports, ShowAssumptionsOnBottomReports, True, DrawMyResults, dsIndex, 6, 8, 10, False, -1, -1)
+                    ' With useInfoRectInSketches, the image is stamped with the stage name,
+                    ' engineer, company, shortened file name and today's date. Otherwise the plain
+                    ' drawing is added.
+                    If useInfoRectInSketches Then myRep.addImage(0, Utils.insertInfoRectangle(myimage, Project3D.DesignSections(dsIndex).Staging(0).S(stIndex).Name, Project3D.GeneralInfo.Engineer, Project3D.GeneralInfo.Company, Utils.infoRectOwner, Utils.infoRectVersion, MyfileName, System.DateTime.Now.ToShortDateString, OptUseBasicInfo)) Else myRep.addImage(0, myimage)
                 End Using
                 Return myRep.getReport
             Catch ex As Exception
