@@ -216,40 +216,39 @@ Partial Module Reports
                     MOD_DrawDeepEX2D.ShowGrid = False
 
                     Try
-                    Call MOD_DrawDeepEX2D.DrawDeepEX2D.UpdateExcavationStages(P3, DS, g, w2, h2, DS.ProjectInfo, DS.GlobalXY, nst, xo, zo, MOD_DrawDeepEX2D.ShowInfoOnSideInReports, MOD_DrawDeepEX2D.ShowAssumptionsOnBottomReports, False, MOD_DrawDeepEX2D.DrawMyResults, dsIndex, MyLW, MyMW, MyHW, False, -1, -1)
-                    Dim plist As New List(Of MOD_NewDrawingFunctions.DetectionPath)
-                    Call MOD_DrawDeepEX2D.DrawDeepEX2D.DrawConnectedSiteMasterData(g, DS, nst, DS.GlobalXY, xo, zo, plist, MyS)
+                        Call MOD_DrawDeepEX2D.DrawDeepEX2D.UpdateExcavationStages(P3, DS, g, w2, h2, DS.ProjectInfo, DS.GlobalXY, nst, xo, zo, MOD_DrawDeepEX2D.ShowInfoOnSideInReports, MOD_DrawDeepEX2D.ShowAssumptionsOnBottomReports, False, MOD_DrawDeepEX2D.DrawMyResults, dsIndex, MyLW, MyMW, MyHW, False, -1, -1)
+                        Dim plist As New List(Of MOD_NewDrawingFunctions.DetectionPath)
+                        Call MOD_DrawDeepEX2D.DrawDeepEX2D.DrawConnectedSiteMasterData(g, DS, nst, DS.GlobalXY, xo, zo, plist, MyS)
 
                     Finally
-                    ' Restores the display flags saved above. This runs whether or not the drawing
-                    ' calls return normally.
-                    MOD_DrawDeepEX2D.Show_XY = bShow_XY
-                    MOD_DrawDeepEX2D.Show_MinMax = bShow_MinMax
-                    MOD_DrawDeepEX2D.Show_Envelopes = bShow_Envelopes
-                    MOD_DrawDeepEX2D.Show_AnalysisSummary = bShow_AnalysisSummary
-                    MOD_DrawDeepEX2D.Show_AllBuildings = bShow_AllBuildings
-                    MOD_DrawDeepEX2D.Show_Dimensions = bShow_Dimensions
-                    MOD_DrawDeepEX2D.Show_SoilSpringParameters = bShow_SoilSpringParameters
-                    MOD_DrawDeepEX2D.Show_Assumptions = bShow_Assumptions
-                    MOD_DrawDeepEX2D.Show_Reinforcement = bShow_Reinforcement
-                    MOD_DrawDeepEX2D.Show_SliceResults = bShow_SliceResults
-                    MOD_DrawDeepEX2D.Show_KpKaValues = bShow_KpKaValues
-                    MOD_DrawDeepEX2D.Show_WaterElevations = bShow_WaterElevations
-                    MOD_DrawDeepEX2D.Show_GlobalEnvelopes = bShow_GlobalEnvelopes
-                    MOD_DrawDeepEX2D.Show_Ratio_Combined = bShow_Ratio_Combined
-                    MOD_DrawDeepEX2D.Show_Ratio_Moment = bShow_Ratio_Moment
-                    MOD_DrawDeepEX2D.Show_Ratio_Shear = bShow_Ratio_Shear
-                    MOD_DrawDeepEX2D.Auto_SoilKP = bAuto_SoilKP
-                    MOD_DrawDeepEX2D.Auto_SoilKP_Caquot = bAuto_SoilKP_Caquot
-                    MOD_DrawDeepEX2D.Show_SpringNONLEVEL = bShow_SpringNONLEVEL
-                    MOD_DrawDeepEX2D.Show_SpringFiles = bShow_SpringFiles
-                    MOD_DrawDeepEX2D.Show_EuropeanBeamDimensions = bShow_EuropeanBeamDimensions
-                    MOD_DrawDeepEX2D.Show_InfoOnSide = bShow_InfoOnSide
-                    MOD_DrawDeepEX2D.Show_InfoOnSideInPrint = bShow_InfoOnSideInPrint
-                    MOD_DrawDeepEX2D.Show_WallRatiosAsDiagrams = bShow_WallRatiosAsDiagrams
-                    MOD_DrawDeepEX2D.ShowAxes = bShowAxes
-                    MOD_DrawDeepEX2D.ShowGrid = bShowGrid
-                    g.Dispose()
+                        ' Restores the display flags saved above, also when a drawing call fails.
+                        MOD_DrawDeepEX2D.Show_XY = bShow_XY
+                        MOD_DrawDeepEX2D.Show_MinMax = bShow_MinMax
+                        MOD_DrawDeepEX2D.Show_Envelopes = bShow_Envelopes
+                        MOD_DrawDeepEX2D.Show_AnalysisSummary = bShow_AnalysisSummary
+                        MOD_DrawDeepEX2D.Show_AllBuildings = bShow_AllBuildings
+                        MOD_DrawDeepEX2D.Show_Dimensions = bShow_Dimensions
+                        MOD_DrawDeepEX2D.Show_SoilSpringParameters = bShow_SoilSpringParameters
+                        MOD_DrawDeepEX2D.Show_Assumptions = bShow_Assumptions
+                        MOD_DrawDeepEX2D.Show_Reinforcement = bShow_Reinforcement
+                        MOD_DrawDeepEX2D.Show_SliceResults = bShow_SliceResults
+                        MOD_DrawDeepEX2D.Show_KpKaValues = bShow_KpKaValues
+                        MOD_DrawDeepEX2D.Show_WaterElevations = bShow_WaterElevations
+                        MOD_DrawDeepEX2D.Show_GlobalEnvelopes = bShow_GlobalEnvelopes
+                        MOD_DrawDeepEX2D.Show_Ratio_Combined = bShow_Ratio_Combined
+                        MOD_DrawDeepEX2D.Show_Ratio_Moment = bShow_Ratio_Moment
+                        MOD_DrawDeepEX2D.Show_Ratio_Shear = bShow_Ratio_Shear
+                        MOD_DrawDeepEX2D.Auto_SoilKP = bAuto_SoilKP
+                        MOD_DrawDeepEX2D.Auto_SoilKP_Caquot = bAuto_SoilKP_Caquot
+                        MOD_DrawDeepEX2D.Show_SpringNONLEVEL = bShow_SpringNONLEVEL
+                        MOD_DrawDeepEX2D.Show_SpringFiles = bShow_SpringFiles
+                        MOD_DrawDeepEX2D.Show_EuropeanBeamDimensions = bShow_EuropeanBeamDimensions
+                        MOD_DrawDeepEX2D.Show_InfoOnSide = bShow_InfoOnSide
+                        MOD_DrawDeepEX2D.Show_InfoOnSideInPrint = bShow_InfoOnSideInPrint
+                        MOD_DrawDeepEX2D.Show_WallRatiosAsDiagrams = bShow_WallRatiosAsDiagrams
+                        MOD_DrawDeepEX2D.ShowAxes = bShowAxes
+                        MOD_DrawDeepEX2D.ShowGrid = bShowGrid
+                        g.Dispose()
                     End Try
                     If tempL.SketchLayout = 2 Then
                         ' Layout 2 is drawn landscape and then turned 90 degrees counterclockwise
