@@ -24,8 +24,7 @@ Public Class SandAPI
         Me.angle = CSng(angle)
         ' Dr is linear in the friction angle: 35 gives 40, 25 gives 0.
         Me.Dr = CSng(4 * angle - 100)
-        ' Zero or a negative Ksub selects the fitted K curves; a positive value is used as
-        ' given.
+        ' Zero or a negative Ksub selects the fitted K curves; a positive value is used as given.
         If Ksub <= 0 Then
             If UnderWater = True Then
                 K = -10.61 * angle ^ 4 + 1485.14 * angle ^ 3 - 77526.37 * angle ^ 2 + 1792098.14 * angle - 15484757.63
