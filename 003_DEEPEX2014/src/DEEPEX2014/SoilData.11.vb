@@ -252,7 +252,6 @@ Partial Class SoilData
       If RetVal = DialogResult.OK Then
         ' 189 is the legacy file number. It is closed first in case it was left open.
         Dim OPBUFF As Integer = 189
-        ' Any error while writing is reported to the user.
         Try
           ' "~" is the field separator and must match the one used by SoilFromDatabase when loading.
           Dim ss As String = SoilToDatabase(MySoils(ns), MyVersion, Project3D.GeneralInfo, "~")
