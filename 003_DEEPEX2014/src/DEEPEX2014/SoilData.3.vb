@@ -73,7 +73,7 @@ Partial Public Class SoilData
         Catch
         End Try
         Try
-            ' The slider holds tenths of gt except under unit system 1, as Soil_ToTrackbars fills it.
+            ' The slider holds tenths of gt except under unit system 1, as in Soil_ToTrackbars.
             TRC_Gt.Value = MySoils(nSoilList).gt * If(Project3D.DesignSections(0).ProjectInfo.UnitSystem = 1, 1, 10)
         Catch ex As Exception
         End Try
