@@ -363,9 +363,8 @@ Partial Public Class SoilData
     End Sub
 
     ''' <summary>
-    ''' The weight slider holds integers. Under unit systems 2 and up (their slider ranges are set in
-    ''' tenths by UpdateSoilUnits) it stores gt times 10 to keep one decimal, so gt 1.9 becomes 19,
-    ''' as TRC_Gt_Scroll reads it.
+    ''' The weight slider holds integers. Under unit systems 2 and up it stores gt times 10 to keep
+    ''' one decimal, so gt 1.9 becomes 19.
     ''' </summary>
     Private Sub Soil_ToTrackbars(ByRef MySL As Soil, ByRef MyU As Integer)
         TRC_Su.Value = MySL.Su
