@@ -757,9 +757,9 @@ Friend Class SteelVarSec
     End Sub
     Public Function getMass()
         Dim output As Double
-        ' Weight of the grout disc, when grouted, plus the steel area, divided by water unit weight times ConvG.
-        ' Example: D=0.5, concrete g=24, steel A=0.01, steel g=78.5, water g=10 and ConvG=1 give
-        ' (4.712+0.785)/10 ≈ 0.55.
+        ' Weight of the grout disc, when grouted, plus the steel area, divided by water unit weight
+        ' times ConvG. Example: D=0.5, concrete g=24, steel A=0.01, steel g=78.5, water g=10 and
+        ' ConvG=1 give (4.712+0.785)/10 ≈ 0.55.
         If HasConcrete Then output = (Math.PI * (Me.D ^ 2) / 4) * Project3D.Concrete(ConcreteId).g
         output = output + Project3D.Steel(0).g * steelbeam.A
         Return output / (Project3D.DesignSections(0).Water(0).g * Project3D.DesignSections(0).ProjectInfo.ConvG)
