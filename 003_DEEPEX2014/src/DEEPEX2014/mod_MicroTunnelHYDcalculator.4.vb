@@ -331,12 +331,8 @@ Partial Module MOD_MicroTunnelHYDcalculator
                             Ftotal = 1.44
                             If MyI.UnitSystem > 1 Then Ftotal = 70 * MOD_UnitConversions.DetermineUnitConvertorStress(2, MyI.UnitS) 'Stress
                         Case 1
-                            Ftotal = FluidHydrokineticPressure
-                            If MyI.UnitSystem > 1 Then
-                                Ftotal = FluidHydrokineticPressure 'Stress
-                            Else
-                                Ftotal *= 0.144
-                            End If
+                            Ftotal = FluidHydrokineticPressure 'Stress
+                            If MyI.UnitSystem <= 1 Then Ftotal *= 0.144
                     End Select
                     ' Point force on the annulus between Rpipe and Ro, halved, added once per node
                     ' rather than per length. It is only reached when KineticDragCalculationMode
