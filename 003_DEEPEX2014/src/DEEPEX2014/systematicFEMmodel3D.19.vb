@@ -333,7 +333,6 @@ Partial Class systematicFEMmodel3D
                     stresses(i - 1, j) = CDbl(dline(j))
                 Next
             Next
-            inreader.Close()
         End Using
     End Sub
 
