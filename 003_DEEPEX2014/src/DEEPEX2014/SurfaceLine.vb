@@ -432,7 +432,7 @@ there:
 
                     str(myRockRows + 2, ir) = Ctxt
                 Next
-                ' The springs block moves the start column past its three columns for the groups that follow.
+                ' The groups that follow start after the three springs columns.
                 Plaxis = myDeSp + 3
                 myRockRows = myDeSp + 3
                 myDeSp = myRockRows
