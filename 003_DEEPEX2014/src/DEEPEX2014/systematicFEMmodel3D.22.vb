@@ -190,8 +190,8 @@ Partial Public Class systematicFEMmodel3D
 
 
             Next
-            ' At the top point Paxial takes the Bot reading, just below the head. The head loads below
-            ' come from the Bot side of point 0.
+            ' At the top point Paxial takes the Bot reading, just below the head. The head loads
+            ' below come from the Bot side of point 0.
             MyRes.StressPoints(MyN).PYpileRES(0).Paxial = MyRes.StressPoints(MyN).PYpileRES(0).PaxialBot
             ' The axial force is split by sign. Paxial = 120 gives Fx 120 and FxTension 0, and
             ' Paxial = -40 gives Fx 0 and FxTension -40.
