@@ -117,15 +117,15 @@ Namespace DEEPEX2014
 				For i As Integer = 0 To build.Foot.GetUpperBound(0)
 					For j As Integer = 0 To build.Foot.GetUpperBound(1)
 						If build.Foot(i, j).y <= ymax And build.Foot(i, j).y >= ymin Then
-						Dim xi As Object = build.Foot(i, j).x - build.Foot(i, j).Bx / 2
-						Dim xf As Object = build.Foot(i, j).x + build.Foot(i, j).Bx / 2
+							Dim xi As Object = build.Foot(i, j).x - build.Foot(i, j).Bx / 2
+							Dim xf As Object = build.Foot(i, j).x + build.Foot(i, j).Bx / 2
 
-						Dim zi As Object = build.Foot(i, j).z(stg)
-						' Spreads the footing load over its width and the slice:
-						' 1/Bx/By*(By/(ymax-ymin)) reduces to 1/(Bx*(ymax-ymin)). Bx=2 and slice 5
-						' give w=0.1, so P=100 with LF=1.5 writes 15.
-						Dim w As Double = 1.0 / build.Foot(i, j).Bx / build.Foot(i, j).By * (build.Foot(i, j).By / (ymax - ymin))
-						Me.activateLoadFooting(factor, trianglelist, outputFile, stg, xi, xf, zi, zi, build.Foot(i, j).P(stg) * Me.MyLF(stg) * w)
+							Dim zi As Object = build.Foot(i, j).z(stg)
+							' Spreads the footing load over its width and the slice:
+							' 1/Bx/By*(By/(ymax-ymin)) reduces to 1/(Bx*(ymax-ymin)). Bx=2 and slice 5
+							' give w=0.1, so P=100 with LF=1.5 writes 15.
+							Dim w As Double = 1.0 / build.Foot(i, j).Bx / build.Foot(i, j).By * (build.Foot(i, j).By / (ymax - ymin))
+							Me.activateLoadFooting(factor, trianglelist, outputFile, stg, xi, xf, zi, zi, build.Foot(i, j).P(stg) * Me.MyLF(stg) * w)
 						End If
 					Next j
 				Next i
