@@ -116,10 +116,10 @@ Public Class classPolygonSlice
                 'write id number of centroid
 
                 Using fontsliced As New System.Drawing.Font("Arial", 8)
-                ' The -6 lifts the number above the centroid mark.
-                surf.DrawString(i.ToString, fontsliced, Brushes.Black,
-                                   New PointF(CSng(Xo + (Me.slicedPolygons(i).centroid.x - MyG.Left) * SCL),
-                                              CSng(Yo + (MyG.Top - Me.slicedPolygons(i).centroid.y) * SCL) - 6))
+                    ' The -6 lifts the number above the centroid mark.
+                    surf.DrawString(i.ToString, fontsliced, Brushes.Black,
+                                       New PointF(CSng(Xo + (Me.slicedPolygons(i).centroid.x - MyG.Left) * SCL),
+                                                  CSng(Yo + (MyG.Top - Me.slicedPolygons(i).centroid.y) * SCL) - 6))
                 End Using
 
             Next i
@@ -342,9 +342,9 @@ Public Class classPolygonSlice
                                  CSng(Xo + (poly.vertex(poly.vertex(i).linkNext).x - MyG.Left) * SCL),
                                  CSng(Yo + (MyG.Top - poly.vertex(poly.vertex(i).linkNext).y) * SCL))
                 Using font1 As New System.Drawing.Font("Arial", 6)
-                surf.DrawString(thisPathcount.ToString, font1, Brushes.Black,
-                                   New PointF(CSng(Xo + (poly.vertex(i).x - MyG.Left) * SCL),
-                                              CSng(Yo + (MyG.Top - poly.vertex(i).y) * SCL) - 6))
+                    surf.DrawString(thisPathcount.ToString, font1, Brushes.Black,
+                                       New PointF(CSng(Xo + (poly.vertex(i).x - MyG.Left) * SCL),
+                                                  CSng(Yo + (MyG.Top - poly.vertex(i).y) * SCL) - 6))
                 End Using
                 thisPathcount += 1
             End If
