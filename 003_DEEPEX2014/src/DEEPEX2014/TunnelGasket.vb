@@ -123,8 +123,7 @@ Public Module MOD_TunnelGasket
                     Case "website" : Me.webSite = nodeL.InnerText
                     Case "describe" : Me.describe = nodeL.InnerText
                     Case "TAG" : Me.TAG = nodeL.InnerText
-                    ' Text is written through the current culture, so either decimal separator
-                    ' may appear. It is read with a dot separator after mapping a comma to a dot.
+                    ' The culture that wrote the file may have used a comma as decimal separator.
                     Case "WidthMM" : Me.WidthMM = Double.Parse(nodeL.InnerText.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture)
                     ' ReadXMLlist replaces the field with a fresh list, so reading overwrites any
                     ' diagrams already present instead of appending.
