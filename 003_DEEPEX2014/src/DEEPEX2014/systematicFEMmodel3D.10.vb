@@ -218,8 +218,8 @@ Partial Public Class systematicFEMmodel3D
                     Continue For
                 End If
                 LAG_PROP = MOD_Walls.Plate3DpropertyGenerator.GenerateFromWallSectionLagging(wALAGG, P3.GeneralInfo, P3)
-                ' iNODES is passed by reference here, so node ids used inside advance the
-                ' caller's counter. The top-to-bottom variant also takes it by reference.
+                ' iNODES is passed by reference, so node ids used inside advance the caller's
+                ' counter, as in the top-to-bottom variant.
                 A_LAG_ELEMENTS = GenerateLaggingPlateElementsBetweenBeams(TABS, nST, NTPNOlimit(iNODE), NTPNOlimit(iNODE + 1), LagNodeTAG(iNODE), LagNodeTAG(iNODE + 1), LAG_PROP, iNODES, LagBasetag)
 
             Else
