@@ -619,7 +619,7 @@ there1:
 
 
             ' bREbuild starts True, so the default boring is always reset here, as the note above
-            ' says; the loop below resets the other borings only when they have no layers.
+            ' says.
             If bREbuild Then
                 i = DS.BoringIndex
                 If P3.Borings(DS.BoringIndex) Is Nothing Then P3.Borings(DS.BoringIndex) = New Boring(False, False)
