@@ -22,6 +22,8 @@ Namespace DEEPEX2014
             Dim SlabBolts As New List(Of FEtieback3D)
 
             Dim TunnelRings As New List(Of FESlabCollection)
+            Dim RingSections As New List(Of Integer)
+            Dim RingPoints As New List(Of Integer)
 
             ' Each ring spans P1 to P2, so the last point only closes the previous segment. With
             ' fewer than two items no ring is built.
@@ -54,6 +56,8 @@ Namespace DEEPEX2014
                     ' A step of 3 makes each lining slab span three perimeter intervals.
                     Dim theRing As FESlabCollection = AddCircularRing(P1, P2, S1, S2, Tbmsection, myplate, NodeIdCounter, activeLining, 3)
                     TunnelRings.Add(theRing)
+                    RingSections.Add(c)
+                    RingPoints.Add(i)
 
                     If S1.Cuts.Count = 1 Then
 
@@ -82,10 +86,11 @@ Namespace DEEPEX2014
 
             Next
 
-            ' Rings are connected in the order they were added: by point, then by section index.
+            ' Each ring is connected to the next ring of the same section index.
             If TunnelRings.Count > 1 Then
                 For i = 0 To TunnelRings.Count - 2
-                    TunnelRings(i).AddConnectionsToNextRing(TunnelRings(i + 1))
+                    Dim j As Integer = RingSections.IndexOf(RingSections(i), i + 1)
+                    If j > 0 Then TunnelRings(i).AddConnectionsToNextRing(TunnelRings(j))
                 Next
 
             End If
@@ -99,18 +104,18 @@ Namespace DEEPEX2014
 
             'now adds elements to model
             VolumeExcavations.AddRange(tbmVolumes)
-            ' Ring k is paired with MyItems k and k+1. This matches the build order only when each
-            ' point has one section. Bolts always use the outer perimeter of section 0.
+            ' Each ring is paired with the points and the section it was built from. Bolts use the
+            ' outer perimeter of that section.
             If U.Bolts.Count > 0 Then
 
                 Dim idCoun As Integer = -1
                 For Each Mysl As FESlabCollection In TunnelRings
 
                     idCoun += 1
-                    Dim P1 As MOD_UtilityLines.ItemLinePoint = MyItems(idCoun)
-                    Dim P2 As MOD_UtilityLines.ItemLinePoint = MyItems(idCoun + 1)
+                    Dim P1 As MOD_UtilityLines.ItemLinePoint = MyItems(RingPoints(idCoun))
+                    Dim P2 As MOD_UtilityLines.ItemLinePoint = MyItems(RingPoints(idCoun) + 1)
 
-                    Dim FeBolt As List(Of FEtieback3D) = GetTiebacksFEAtSlabRing(U, Mysl, slot_TAG, P1.Sections(0).outer, P2.Sections(0).outer, P1.TAG, OptUseCalcItemTags)
+                    Dim FeBolt As List(Of FEtieback3D) = GetTiebacksFEAtSlabRing(U, Mysl, slot_TAG, P1.Sections(RingSections(idCoun)).outer, P2.Sections(RingSections(idCoun)).outer, P1.TAG, OptUseCalcItemTags)
                     If FeBolt IsNot Nothing Then Bolts.AddRange(FeBolt)
 
                 Next
@@ -171,15 +176,15 @@ Namespace DEEPEX2014
             If TBMpressures.Count = 0 Then Exit Sub
 
             Dim isActive(0 To nST) As Boolean
-            Dim totalpress As Double = 0
+            Dim totalpress(0 To nST) As Double
             Dim isTBMpress As Boolean = False
 
-            ' A single magnitude is used for all stages: the pressure of the last listed stage
-            ' within range. Stages 2 (100) and 4 (150) give 150, active in stages 2 and 4 only.
+            ' Each listed stage within range keeps its own pressure. Stages 2 (100) and 4 (150)
+            ' give 100 in stage 2 and 150 in stage 4, active in stages 2 and 4 only.
             For Each item In TBMpressures
 
                 If item.MyN <= nST Then
-                    totalpress = item.InternalPressure
+                    totalpress(item.MyN) = item.InternalPressure
                     isActive(item.MyN) = True
                     isTBMpress = True
                 End If
@@ -204,11 +209,11 @@ Namespace DEEPEX2014
         End Sub
 
         ''' <summary>
-        ''' The pressure acts along the slab normal taken from dir1 and dir2. The magnitude is the
-        ''' same in every stage; IsActive alone decides when it applies. The stage count comes from
+        ''' The pressure acts along the slab normal taken from dir1 and dir2. Stage j takes the
+        ''' magnitude press(j); IsActive alone decides when it applies. The stage count comes from
         ''' the length of IsActive.
         ''' </summary>
-        Public Function AddRadialSoilPressureAtSlab(ByRef Fe3 As FEslab3D, ByRef press As Double, ByRef IsActive As Boolean()) As FEplaneloadSoil3D
+        Public Function AddRadialSoilPressureAtSlab(ByRef Fe3 As FEslab3D, ByRef press As Double(), ByRef IsActive As Boolean()) As FEplaneloadSoil3D
             Dim norm() As Double
             norm = Mod_Math.VectorOperations.GetNormalUnitVector(Fe3.dir1, Fe3.dir2)
 
@@ -224,9 +229,9 @@ Namespace DEEPEX2014
             Dim InstalledLoading As FEplaneloadSoil3D
 
             For j = 0 To Nst
-                pxTBM(j) = (press * norm(0))
-                pyTBM(j) = (press * norm(1))
-                pzTBM(j) = (-press * norm(2))
+                pxTBM(j) = (press(j) * norm(0))
+                pyTBM(j) = (press(j) * norm(1))
+                pzTBM(j) = (-press(j) * norm(2))
             Next
 
             For p = 0 To Fe3.xp.GetUpperBound(0)
@@ -252,15 +257,15 @@ Namespace DEEPEX2014
             If TBMpressures.Count = 0 Then Return Nothing
 
             Dim isActive(0 To nST) As Boolean
-            Dim totalpress As Double = 0
+            Dim totalpress(0 To nST) As Double
             Dim isTBMpress As Boolean = False
 
             For Each item In TBMpressures
 
-                ' As with the radial pressure, the last listed stage in range sets the magnitude
-                ' for all active stages.
+                ' As with the radial pressure, each listed stage in range keeps its own
+                ' magnitude.
                 If item.MyN <= nST Then
-                    totalpress = item.facePressure
+                    totalpress(item.MyN) = item.facePressure
                     isActive(item.MyN) = True
                     isTBMpress = True
 
@@ -289,7 +294,7 @@ Namespace DEEPEX2014
 
             Return RESULT
         End Function
-        Public Function AddSurchargeForOnPerimeter(ByRef PER As List(Of FEnode3D), ByRef DIR As MOD_RC_Slab.Node3D, ByRef press As Double, ByRef IsActive As Boolean(), ByRef MyTAG As String, ByRef MyMeshRefinement As Double) As FEplaneloadSoil3D
+        Public Function AddSurchargeForOnPerimeter(ByRef PER As List(Of FEnode3D), ByRef DIR As MOD_RC_Slab.Node3D, ByRef press As Double(), ByRef IsActive As Boolean(), ByRef MyTAG As String, ByRef MyMeshRefinement As Double) As FEplaneloadSoil3D
 
             Dim faceTag As String = "TBMPFACE" & "_" & MyTAG
 
@@ -303,9 +308,9 @@ Namespace DEEPEX2014
             Dim InstalledLoading As FEplaneloadSoil3D
 
             For j = 0 To Nst
-                pxTBM(j) = (press * DIR.X)
-                pyTBM(j) = (press * DIR.Y)
-                pzTBM(j) = (-press * DIR.Z)
+                pxTBM(j) = (press(j) * DIR.X)
+                pyTBM(j) = (press(j) * DIR.Y)
+                pzTBM(j) = (-press(j) * DIR.Z)
             Next
 
             InstalledLoading = New FEplaneloadSoil3D(faceTag, PER, pxTBM, pyTBM, pzTBM, IsActive, MyMeshRefinement, IsActive.GetUpperBound(0))
@@ -314,6 +319,7 @@ Namespace DEEPEX2014
 
 
         End Function
+
         ''' <summary>
         ''' Turns the volume loss percent into an imposed inward radial displacement of the ring's
         ''' slabs. This is only done when the section has a single area.
