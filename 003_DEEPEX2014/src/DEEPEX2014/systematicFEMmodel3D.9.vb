@@ -4,6 +4,7 @@ Partial Class systematicFEMmodel3D
 
     Public Sub GenerateTunnelAtCenterLinesNATM(ByRef MyItems As List(Of ItemLinePoint), ByVal OptModelAsSlab As Boolean, ByVal nST As Integer, ByRef NodeIdCounter As Integer, ByRef U As ItemLineSegment, ByRef OptUseCalcItemTags As Boolean)
         Dim LiningRingItems As New List(Of FESlabCollection)
+        Dim LiningRingPointIndex As New List(Of Integer)
         Dim VolumesAdded As New List(Of FEexcavationVolume3D)
 
         Dim BoltsAdded As New List(Of String)
@@ -156,6 +157,7 @@ Partial Class systematicFEMmodel3D
 
             If UnitItemSlabRing.Items.Count > 0 Then
                 LiningRingItems.Add(UnitItemSlabRing)
+                LiningRingPointIndex.Add(iPT)
             End If
         Next
         ' Consecutive rings are linked only after every ring is built, so each link sees the
@@ -176,11 +178,10 @@ Partial Class systematicFEMmodel3D
 
                 i = i + 1
 
-                ' Ring i is paired with points i and i+1. This holds only while every point pair
-                ' produced a non-empty ring at the item-count check below, because empty rings are
-                ' not added to the list.
-                Dim itemPT1 = MyItems(i)
-                Dim itemPT2 = MyItems(i + 1)
+                ' Ring i is paired with the point index recorded when it was added and the point
+                ' after it, because empty rings are not added to the list.
+                Dim itemPT1 = MyItems(LiningRingPointIndex(i))
+                Dim itemPT2 = MyItems(LiningRingPointIndex(i) + 1)
                 ' BoltsAdded is shared by all rings, so a bolt tag becomes at most one tieback
                 ' even if it matches more than one ring.
                 Dim Tbsec = GetTiebacksFEAtSlabRing(U, FELining, BoltsAdded, itemPT1.Sections(0).outer, itemPT2.Sections(0).outer, itemPT1.TAG, OptUseCalcItemTags)
@@ -357,8 +358,9 @@ Partial Class systematicFEMmodel3D
                     Dim newEnd As New Node3D
                     Dim AtaSlabTAG As String
                     ' The bolt is attached to the slab on the side of the nearer neighbour. A tie
-                    ' goes to the following segment.
-                    If LeftDist < RightDist Then
+                    ' goes to the following segment. At either end of the open ring the only
+                    ' adjacent slab is used.
+                    If (LeftDist < RightDist And iCLOSEST > 0) Or iCLOSEST = NVER Then
                         ' This relies on ring item k spanning perimeter points k and k+1. The slab
                         ' on the previous segment sits at index iCLOSEST_PREV; the slab on the
                         ' following segment sits at iCLOSEST.
