@@ -409,7 +409,7 @@ Partial Friend Class systematicInteractor
 
         ' Plugged right marks the right face of walls(0) and, when there is a second wall, the
         ' left face of walls(1). Plugged left marks only the left face of walls(0).
-        If Pluggedrw Then
+        If Pluggedrw AndAlso walls.Count > 0 Then
             Active_rws(0) = True
             If walls.Count > 1 Then
                 Active_lws(1) = True
