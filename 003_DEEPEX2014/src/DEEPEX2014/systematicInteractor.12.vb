@@ -118,7 +118,7 @@ Partial Friend Class systematicInteractor
                 g2pY = y2 * Math.Sin(angle)
 
                 lambda = Math.Sqrt((xiwatertable - soilyi) ^ 2) / Math.Sqrt((soilyf - soilyi) ^ 2)
-                Y1 = 0
+                Y1 = 1#
                 If soilyf = soilyi Then
                     ' For example, soilyi = soilyf = 2 with tables 1 and 4 gives lambda = 1 / (1 +
                     ' 2) = 1/3.
@@ -316,6 +316,7 @@ Partial Friend Class systematicInteractor
         ' until FEMengine.exe exits. The exit code drives the stage flags below.
         femProcess.WaitForExit()
         Dim errcode As Integer = femProcess.ExitCode << 24 >> 24 ' the engine's code, read back as the signed byte a process status is on Linux (its -1 arrives as 255)
+        femProcess.Dispose()
         ' An exit code of -1 marks every stage of every wall as calculated with results. Any other
         ' code n is the engine's stage that failed (its stage 0 is the greenfield, its stage n this
         ' section's stage n-1): stages 0 to n-2 are calculated, stage n-1 is not, yet
