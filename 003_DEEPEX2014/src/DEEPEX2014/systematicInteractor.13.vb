@@ -21,6 +21,7 @@ Partial Friend Class systematicInteractor
             If DS.Stages(i).FEM_IsCalculated Then
                 Dim outdisp As String = url + "/OUTdisp" + (i + 1).ToString + ".txt"
                 Dim disp As New System.IO.StreamReader(outdisp)
+                Try
                 ' The soil node lines come first. SoilNodeNum must equal their count, or every
                 ' later structure reads the wrong line.
                 For j = 1 To SoilNodeNum
@@ -54,7 +55,9 @@ Partial Friend Class systematicInteractor
                 Next
                 For j = 0 To SoilNails.Count - 1
                 Next
-                disp.Close()
+                Finally
+                    disp.Close()
+                End Try
             End If
         Next
 
@@ -70,6 +73,7 @@ Partial Friend Class systematicInteractor
             If DS.Stages(i).FEM_IsCalculated Then
                 Dim out As String = url + "/OUTstress" + (i + 1).ToString + ".txt"
                 Dim ReadFile As New System.IO.StreamReader(out)
+                Try
                 ' The soil element lines come first. SoilElements.Count must equal their count, or
                 ' every later structure reads the wrong line.
                 For j = 1 To SoilElements.Count
@@ -116,7 +120,9 @@ Partial Friend Class systematicInteractor
                 For j = 0 To soilReinforcements.Count - 1
                     soilReinforcements(j).import(i, DS.SoilReinforcements(j), ReadFile)
                 Next
-                ReadFile.Close()
+                Finally
+                    ReadFile.Close()
+                End Try
             End If
         Next
 
@@ -130,6 +136,7 @@ Partial Friend Class systematicInteractor
         If DS.Stages(stg).FEM_IsCalculated Then
             Dim outdisp As String = url + "/OUTdisp" + (stg + 1).ToString + "time" + (tindex + 1).ToString + ".txt"
             Dim disp As New System.IO.StreamReader(outdisp)
+            Try
             For j = 1 To SoilNodeNum
                 'skip soil-disp
                 disp.ReadLine()
@@ -156,7 +163,9 @@ Partial Friend Class systematicInteractor
             Next
             For j = 0 To SoilNails.Count - 1
             Next
-            disp.Close()
+            Finally
+                disp.Close()
+            End Try
         End If
     End Sub
     ''' <summary>
@@ -167,6 +176,7 @@ Partial Friend Class systematicInteractor
         If DS.Stages(stg).FEM_IsCalculated Then
             Dim out As String = url + "/OUTstress" + (stg + 1).ToString + "time" + (tindex + 1).ToString + ".txt"
             Dim ReadFile As New System.IO.StreamReader(out)
+            Try
             For j = 1 To SoilElements.Count
                 'skip soil-disp
                 ReadFile.ReadLine()
@@ -200,7 +210,9 @@ Partial Friend Class systematicInteractor
             For j = 0 To soilReinforcements.Count - 1
                 soilReinforcements(j).import(stg, DS.SoilReinforcements(j), ReadFile)
             Next
-            ReadFile.Close()
+            Finally
+                ReadFile.Close()
+            End Try
         End If
     End Sub
 
