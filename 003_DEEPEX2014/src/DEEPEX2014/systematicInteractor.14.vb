@@ -65,7 +65,7 @@ Partial Class systematicInteractor
         Dim itmp As Integer
         Dim startIndex As Integer = triList.Count - 1
         If OptIncludeHeaders = True Then
-            ReDim S(11, 3 * startIndex + 1)
+            ReDim S(11, 3 * startIndex + 3)
             S(0, 0) = ""
             S(1, 0) = "element id"
             S(2, 0) = "node id"
@@ -80,9 +80,9 @@ Partial Class systematicInteractor
             S(11, 0) = "Excess Pore Pressure (" + DS.ProjectInfo.UnitS + ")"
             itmp = 1
         Else
-            ReDim S(11, 3 * startIndex)
+            ReDim S(11, 3 * startIndex + 2)
         End If
-        For i As Integer = 0 To startIndex - 1
+        For i As Integer = 0 To startIndex
             For j As Integer = 0 To 2
                 S(0, 3 * i + j + itmp) = i
                 S(1, 3 * i + j + itmp) = i + 1
@@ -316,7 +316,7 @@ Partial Class systematicInteractor
         If DS.Stages(stageIndex).FEM_IsCalculated Then ' if stage is calculated, get the displacements
             For i As Integer = 0 To stageIndex ' add all displacements
                 Dim path As String = url + "/OUTdisp" + (i + 1).ToString + ".txt"
-                Dim SR As New IO.StreamReader(path)
+                Using SR As New IO.StreamReader(path)
                 Dim R() As String
                 ' Wall node lines follow the SoilNodeNum soil node lines in each displacement
                 ' file, one line per wall node in wall order. This skip count must match the soil
@@ -332,6 +332,7 @@ Partial Class systematicInteractor
                     Next
                 Next
                 SR.Close()
+                End Using
             Next
         End If
 
@@ -353,7 +354,7 @@ Partial Class systematicInteractor
         If DS.Stages(stageIndex).FEM_IsCalculated Then ' if stage is calculated, get the displacements
             For i As Integer = 0 To stageIndex ' add all displacements
                 Dim path As String = url + "/OUTdisp" + (i + 1).ToString + ".txt"
-                Dim SR As New IO.StreamReader(path)
+                Using SR As New IO.StreamReader(path)
                 Dim R() As String
                 For j As Integer = 1 To SoilNodeNum
                     SR.ReadLine()
@@ -375,6 +376,7 @@ Partial Class systematicInteractor
                     reswalls(j).updateTrianglesDu()
                 Next
                 SR.Close()
+                End Using
             Next
         End If
 
