@@ -9,7 +9,7 @@ Partial Class systematicInteractor
         ' OUTstress1.txt. A missing file throws here. A file with fewer lines than triangles
         ' throws when Split is called on the Nothing that ReadLine returns.
         Dim fileurl As String = url & "/OUTstress" & stg + 1 & ".txt"
-        Dim oSr As New System.IO.StreamReader(fileurl)
+        Using oSr As New System.IO.StreamReader(fileurl)
         Dim line() As String
         For i = 0 To triList.Count - 1
             ' The line is read even for inactive triangles, so line i always belongs to triangle
@@ -42,7 +42,7 @@ Partial Class systematicInteractor
                 End If
             End If
         Next
-        oSr.Close()
+        End Using
     End Sub
 
     Public Sub ImportSoilStressDyn(url As String, ByRef stg As Integer, ByRef triList As List(Of ResultTriangle), ByRef timeIndex As Integer)
@@ -50,7 +50,7 @@ Partial Class systematicInteractor
         ' Same layout and rules as ImportSoilStress, but with one file per time step. For example,
         ' stg 2 and timeIndex 7 read OUTstress3time7.txt.
         Dim fileurl As String = url & "/OUTstress" & stg + 1 & "time" & timeIndex & ".txt"
-        Dim oSr As New System.IO.StreamReader(fileurl)
+        Using oSr As New System.IO.StreamReader(fileurl)
         Dim line() As String
         For i = 0 To triList.Count - 1
             line = oSr.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
@@ -78,7 +78,7 @@ Partial Class systematicInteractor
                 End If
             End If
         Next
-        oSr.Close()
+        End Using
     End Sub
 
     Public Sub ImportSoilDischarge(url As String, ByRef stg As Integer, ByRef triList As List(Of ResultTriangle))
@@ -89,7 +89,7 @@ Partial Class systematicInteractor
         If Not My.Computer.FileSystem.FileExists(fileurl) Then
             Return
         End If
-        Dim oSr As New System.IO.StreamReader(fileurl)
+        Using oSr As New System.IO.StreamReader(fileurl)
         Dim line() As String
         For i = 0 To triList.Count - 1
             line = oSr.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
@@ -111,7 +111,7 @@ Partial Class systematicInteractor
                 End If
             End If
         Next
-        oSr.Close()
+        End Using
 
     End Sub
 
@@ -123,7 +123,7 @@ Partial Class systematicInteractor
         If Not My.Computer.FileSystem.FileExists(fileurl) Then
             Return
         End If
-        Dim oSr As New System.IO.StreamReader(fileurl)
+        Using oSr As New System.IO.StreamReader(fileurl)
         Dim line() As String
         For i = 0 To triList.Count - 1
             line = oSr.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
@@ -141,7 +141,7 @@ Partial Class systematicInteractor
                 End If
             End If
         Next
-        oSr.Close()
+        End Using
 
     End Sub
 
@@ -152,7 +152,7 @@ Partial Class systematicInteractor
         If Not My.Computer.FileSystem.FileExists(fileurl) Then
             Return
         End If
-        Dim oSr As New System.IO.StreamReader(fileurl)
+        Using oSr As New System.IO.StreamReader(fileurl)
         Dim line() As String
         For i = 0 To triList.Count - 1
             line = oSr.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
@@ -169,7 +169,7 @@ Partial Class systematicInteractor
                 End If
             End If
         Next
-        oSr.Close()
+        End Using
 
     End Sub
 
@@ -287,11 +287,13 @@ Partial Class systematicInteractor
             For Nums = 0 To SoilNodeNum - 1
                 Try
                     line = oSr.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
-                    ' File values are multiplied by ConvLD. A short line leaves that node at 0 for
-                    ' this stage.
+                    ' File values are multiplied by ConvLD. A short or unparsable line stops the
+                    ' import with an error.
                     Soilresults(Nums + 1, 0) = Ds.ProjectInfo.ConvLD * line(0)
                     Soilresults(Nums + 1, 1) = Ds.ProjectInfo.ConvLD * line(1)
                 Catch ex As Exception
+                    oSr.Close()
+                    Throw
                 End Try
             Next
             oSr.Close()
@@ -393,9 +395,8 @@ Partial Class systematicInteractor
         S(3) = -10000000
         S(4) = -10000000
         S(5) = -10000000
-        ' Row 0 is never written and holds zeros, yet it is included. As a result, S(0) and S(1)
-        ' never exceed 0, and S(3) to S(5) never fall below 0.
-        For kk = 0 To Soilresults.GetUpperBound(0)
+        ' Row 0 is never written and holds zeros, so the loop starts at row 1.
+        For kk = 1 To Soilresults.GetUpperBound(0)
             S(0) = Math.Min(S(0), Spostob(kk, 0))
             S(1) = Math.Min(S(1), Spostob(kk, 1))
             S(2) = Math.Min(S(2), Math.Sqrt(Spostob(kk, 0) ^ 2 + Spostob(kk, 1) ^ 2))
@@ -466,13 +467,13 @@ Partial Class systematicInteractor
         Dim fileurl As String = url & "/OUTyielding" & stg + 1 & ".txt"
         ' Unlike the other per-triangle imports, every triangle is updated whether active or not.
         ' A file shorter than triList throws.
-        Dim oSr As New System.IO.StreamReader(fileurl)
+        Using oSr As New System.IO.StreamReader(fileurl)
         Dim line() As String
         For i = 0 To triList.Count - 1
             line = oSr.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
             triList(i).isYielding = line(1)
         Next
-        oSr.Close()
+        End Using
     End Sub
 
 
@@ -480,20 +481,20 @@ Partial Class systematicInteractor
         Dim i As Integer
         Dim fileurl As String = url & "/OUTyielding" & stg + 1 & "time" & timeindex & ".txt"
         ' Same rules as importSoilYielding, applied to one time-step file.
-        Dim oSr As New System.IO.StreamReader(fileurl)
+        Using oSr As New System.IO.StreamReader(fileurl)
         Dim line() As String
         For i = 0 To triList.Count - 1
             line = oSr.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
             triList(i).isYielding = line(1)
         Next
-        oSr.Close()
+        End Using
     End Sub
 
 
     Public Sub importSoilState(url As String, ByRef stg As Integer, ByRef triList As List(Of ResultTriangle))
         Dim i As Integer
         Dim fileurl As String = url & "/OUTstate" & stg + 1 & ".txt"
-        Dim oSr As New System.IO.StreamReader(fileurl)
+        Using oSr As New System.IO.StreamReader(fileurl)
         Dim line() As String
         For i = 0 To triList.Count - 1
             line = oSr.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
@@ -503,7 +504,7 @@ Partial Class systematicInteractor
             triList(i).state(1) = CInt(line(2))
             triList(i).state(2) = CInt(line(3))
         Next
-        oSr.Close()
+        End Using
     End Sub
 
 End Class
