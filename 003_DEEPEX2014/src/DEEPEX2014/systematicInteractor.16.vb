@@ -15,7 +15,7 @@ Partial Friend Class systematicInteractor
         ' stg 0 with timeindex 3 reads "OUTstate1time3.txt".
         Dim stagedata As String = url + "/OUTstate" + (stg + 1).ToString + "time" + timeindex.ToString + ".txt"
 
-        Dim sr As StreamReader = New StreamReader(stagedata)
+        Using sr As StreamReader = New StreamReader(stagedata)
 
         ' One line per triangle, in list order. Column 0 is skipped. A file with fewer lines than
         ' triangles makes ReadLine return Nothing and Split throw.
@@ -28,6 +28,7 @@ Partial Friend Class systematicInteractor
 
 
         sr.Close()
+        End Using
 
     End Sub
 
@@ -42,7 +43,7 @@ Partial Friend Class systematicInteractor
             For t As Integer = 0 To DS.Stages(stg).dynaN - 1
                 'imports stage displacements from txt file
                 Dim stagedata As String = url + "/OUTdisp" + (stg + 1).ToString + "time" + (t + 1).ToString + ".txt"
-                Dim sr As StreamReader = New StreamReader(stagedata)
+                Using sr As StreamReader = New StreamReader(stagedata)
                 'reads nodal disp state
                 For n2 As Integer = 1 To SoilNodeNum
                     ' nodeid is the 1-based line number in the file. If it is outside
@@ -58,6 +59,7 @@ Partial Friend Class systematicInteractor
                     End If
                 Next
                 sr.Close()
+                End Using
             Next
         End If
     End Sub
