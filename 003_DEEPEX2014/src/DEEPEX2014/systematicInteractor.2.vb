@@ -80,7 +80,7 @@ Partial Friend Class systematicInteractor
         Dim ngrarity As Integer
         Dim nwalls As Integer
         For k = 0 To DS.Staging.Count - 1
-            If DS.Staging(k).MyWall.UseRT_Wall = True Then
+            If (DS.Staging(k).MyWall.UseRT_Wall = True) And ((DS.Staging(k).RT_Wal.GeneralType = MOD_Walls.eWallGeneralType.MONOLITHIC) Or (DS.Staging(k).RT_Wal.GeneralType = MOD_Walls.eWallGeneralType.DIAPHRAGM)) Then
                 Dim isalldeactivated = True
                 For j = 0 To DS.Nstages
                     If DS.Staging(k).S(j).AnyWallIsActive = True Then
