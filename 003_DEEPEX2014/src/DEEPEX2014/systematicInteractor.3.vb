@@ -92,7 +92,7 @@ Partial Class systematicInteractor
 
             ElseIf SUP.Type = MOD_3D_Project.Project3D.Enumerations.SupportType.Strutt_Braker Then
 
-                If SUP.ConnectionTypeStart > -1 And SUP.ConnectionTypeStart > -1 Then
+                If SUP.ConnectionTypeStart > -1 And SUP.ConnectionTypeEnd > -1 Then
                     Dim EA As Double = DS.GetStrutRakerEA(SUP.MySupport, True, MOD_3D_Project.Project3D.Struts, MOD_3D_Project.Project3D.Steel)
                     Dim EI As Double = DS.GetStrutRakerEI(SUP.MySupport, True, MOD_3D_Project.Project3D.Struts, MOD_3D_Project.Project3D.Steel)
 
