@@ -345,9 +345,9 @@ Partial Class systematicInteractor
                 overrideMultiplier = True
                 multiplier = tempUserCodes(Js).S(0).F_DriveEarth
             End If
-            ' Stage data comes from wall 0, while the driving side comes from the surcharge's own
+            ' Stage data and the driving side both come from the surcharge's own
             ' wall.
-            LoadFactors.Add(MOD_LoadCombinations.LoadFactor_StripSurcharge(Js, sur, indx, DS, DS.Staging(0).S(Js), tempUserCodes(Js), 0, " ", DS.Staging(walltoapply).S(Js).DR_Side, overrideMultiplier, multiplier))
+            LoadFactors.Add(MOD_LoadCombinations.LoadFactor_StripSurcharge(Js, sur, indx, DS, DS.Staging(walltoapply).S(Js), tempUserCodes(Js), 0, " ", DS.Staging(walltoapply).S(Js).DR_Side, overrideMultiplier, multiplier))
         Next
 
         Return LoadFactors
