@@ -152,6 +152,7 @@ loopContinue:
         Dim i As Integer = exeProcess.ExitCode
         If i = 0 Then
         Else
+            Throw New Exception("gmsh exited with code " & i & " while meshing")
         End If
     End Sub
 
@@ -304,6 +305,7 @@ loopContinue:
                               Nodes(new4node).copyme(), Nodes(new5node).copyme(), Nodes(new6node).copyme(), Xcord, ycord, indx, 0, -unitweight, khorizontal, kvertical))
                 SoilElements(SoilElements.Count - 1).KoNC = Mysoils(SoilIndex).KoNC
             Catch ex As Exception
+                AppLog.WriteMSG("FE mesh: gmsh triangle " & (i + 1) & " left out of the soil mesh: " & ex.Message)
             End Try
 
         Next
