@@ -262,7 +262,7 @@ Partial Class systematicInteractor
         Dim i As Integer
 
         Dim E As Double
-        Dim I1 As Integer
+        Dim I1 As Double
 
         For Stg = 0 To Nstages - 1
             i = SoilIndexAt_XYZ(Stg, xc, yc, boring, DS, DS.UseCustomLineMode, Project3D.Soils, Project3D)
@@ -270,7 +270,7 @@ Partial Class systematicInteractor
         Next
         If (i = 0) Then i = 1
 
-        ' I1 is an Integer, so a fractional rEur is rounded to a whole number.
+        ' I1 is a Double, so a fractional rEur is kept as it is.
         I1 = 1
         If (Mysoils(i).Model = 1 And DS.FE_HardeningSoil_Solution = 0) Then
             I1 = Mysoils(i).rEur
