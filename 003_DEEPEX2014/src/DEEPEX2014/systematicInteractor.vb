@@ -59,7 +59,7 @@ Partial Friend Class systematicInteractor
 
 
     'mesh
-    Private lsoil As Integer
+    Private lsoil As Double
     Private meshComp As Integer
     Private meshSup As Integer
 
@@ -162,18 +162,17 @@ Partial Friend Class systematicInteractor
             End If
 
             ' The element size is the model diagonal over the density. For example, width 60 and
-            ' height 80 give diagonal 100; with meshSoil 12 that is 8.33, stored in an Integer as
-            ' 8.
+            ' height 80 give diagonal 100; with meshSoil 12 that is 8.33.
             lsoil = Math.Sqrt((top - bottom) ^ 2 + (left - right) ^ 2) / meshSoil
 
             ' Models wider than four times their height are sized from 4.1 times the height
-            ' instead. For example, height 20 with meshSoil 12 gives 6.83, stored as 7.
+            ' instead. For example, height 20 with meshSoil 12 gives 6.83.
             If Math.Abs(left - right) > (4 * Math.Abs(top - bottom)) Then
                 lsoil = 4.1 * Math.Abs(top - bottom) / meshSoil
             End If
         Else
-            ' CInt rounds to the nearest whole number, with halves going to even.
-            lsoil = CInt(DS.FE_soilmeshDL)
+            ' The user-defined soil mesh size is used as given.
+            lsoil = CDbl(DS.FE_soilmeshDL)
             meshSup = CInt(DS.FE_supportmeshN)
             meshComp = CInt(DS.FE_wallmeshN)
         End If
