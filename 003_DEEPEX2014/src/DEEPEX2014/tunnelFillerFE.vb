@@ -142,7 +142,7 @@ Public Class tunnelFillerFE
         ' Both bounds shift up by 1e-6, so the top boundary counts as inside and the bottom
         ' boundary as outside.
         If zp <= xp * Math.Tan(theta) + ztop + 0.000001 Then
-            If zp > xp * Math.Tan(theta) + zbottom + 0.000001 Then
+            If zp > xp * Math.Tan(thetabot) + zbottom + 0.000001 Then
                 Return True
             End If
         End If
