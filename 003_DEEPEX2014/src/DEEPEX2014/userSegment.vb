@@ -86,10 +86,11 @@ Public Class userSegment
 
     ''' <summary>
     ''' The first value codes the kind: 0 for a line, 1 for a three-point arc, 2 for anything else;
-    ''' arcs add getvalsxint and getvalsyint. Values are appended to the shared returnlist on each
+    ''' arcs add getvalsxint and getvalsyint. returnlist is replaced with a new list on each
     ''' call.
     ''' </summary>
     Public Function GetVals()
+        returnlist = New List(Of Double)
         If SegmentSetter = "Line" Then
             returnlist.Add(0)
             Return returnlist
@@ -209,17 +210,17 @@ Public Class userSegment
 
             Dim yc As Double
 
-            yc = (E - A * F / C) / (B - A * D / C)
+            yc = (A * F - C * E) / (A * D - B * C)
 
-            Dim xc As Double = (F - D * yc) / C
+            Dim xc As Double = (E * D - B * F) / (A * D - B * C)
 
             ' This local Rarc hides the field, so drawing never changes the stored Rarc, Xcarc or
             ' Ycarc that inarc uses.
             Dim Rarc As Double = Math.Sqrt((xo - xc) ^ 2 + (yo - yc) ^ 2)
 
-            yc = (E - A * F / C) / (B - A * D / C)
-            xc = (F - D * yc) / C
-            ' Collinear points, or xint equal to xo, make C or the denominator zero. Double then
+            yc = (A * F - C * E) / (A * D - B * C)
+            xc = (E * D - B * F) / (A * D - B * C)
+            ' Collinear points make the determinant zero. Double then
             ' gives NaN or Infinity, and the arc falls back to the chord midpoint.
             If Double.IsNaN(Rarc) Or Double.IsInfinity(Rarc) Then
                 xl.Add((xo + Me.x) / 2)
@@ -521,9 +522,13 @@ Public Class userSegment
 
             Dim segvar1 = SegmentsIntersecting(segskew, segray)
 
-            ' Touching an edge or a vertex counts as inside at once. Only proper crossings, code
-            ' 3, are counted for the odd-even rule.
-            If segvar1(0) = 1 Or segvar1(0) = 2 Then
+            ' Touching an edge or a vertex counts as inside at once. Proper crossings, code
+            ' 3, are counted for the odd-even rule. A ray through a vertex counts for an edge
+            ' only when the edge's other end lies to the left of the ray.
+            If segvar1(0) = 2 AndAlso segvar1.Length = 3 AndAlso segvar1(1) = 2 Then
+                Dim k As Integer = If(segvar1(2) = 2, i, i + 1)
+                If cross2D(New MeshNode(0, xp - xmax, yp - ymax, 0), New MeshNode(0, xpol(k) - xmax, ypol(k) - ymax, 0)) > 0 Then j = j + 1
+            ElseIf segvar1(0) = 1 Or segvar1(0) = 2 Then
                 Return True
             ElseIf segvar1(0) = 3 Then
                 j = j + 1
