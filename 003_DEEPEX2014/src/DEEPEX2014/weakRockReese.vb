@@ -64,7 +64,7 @@ Namespace DEEPEX2014
         If -zi1 <= 3 * D Then
             pultimate = alpha * ar * uniaxialQu * D * (1.0 - 1.4 * zi1 / D)
 
-            yempirical = 100 + 400 * -zi1 / 3 * D
+            yempirical = 100 + 400 * -zi1 / (3 * D)
 
         Else
             pultimate = alpha * 5.2 * ar * uniaxialQu * D
@@ -110,7 +110,7 @@ Namespace DEEPEX2014
         Dim pultimate As Single, yempirical As Single
         If -zi1 <= 3 * D Then
             pultimate = alpha * ar * uniaxialQu * D * (1.0 - 1.4 * zi1 / D)
-            yempirical = 100 + 400 * -zi1 / 3 * D
+            yempirical = 100 + 400 * -zi1 / (3 * D)
         Else
             pultimate = alpha * 5.2 * ar * uniaxialQu * D
             yempirical = 500
