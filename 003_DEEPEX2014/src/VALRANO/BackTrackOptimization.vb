@@ -253,7 +253,7 @@ Class BackTrackOptimization
         linesperproc = lineNum \ Procnum
 
         'create task counter
-        Dim NtaskCnt As Object = Procnum
+        Dim NtaskCnt As Integer = Procnum
 
         'create reset to monitor status when all threads stop
         Using resetEvent As New System.Threading.ManualResetEvent(False)
@@ -321,9 +321,10 @@ Class BackTrackOptimization
 
         pinf.WorkingDirectory = analysisurl.TrimEnd("\"c)
         pinf.WindowStyle = ProcessWindowStyle.Normal
-        Dim pr As Process = System.Diagnostics.Process.Start(pinf)
-        pr.WaitForExit()
-        Return pr.ExitCode << 24 >> 24 ' the engine's code, read back as the signed byte a process status is on Linux (its -1 arrives as 255)
+        Using pr As Process = System.Diagnostics.Process.Start(pinf)
+            pr.WaitForExit()
+            Return pr.ExitCode << 24 >> 24 ' the engine's code, read back as the signed byte a process status is on Linux (its -1 arrives as 255)
+        End Using
 
     End Function
 
