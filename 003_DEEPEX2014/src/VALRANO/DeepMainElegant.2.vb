@@ -179,6 +179,7 @@ Partial Public Class DeepMainElegant
 
         End If
 
+        UseWall2 = Project3D.DesignSections(DesignSection).GetNumberOfWalls > 0
         Try
             RTXT_SurfaceEL_Center.Visible = UseWall2
             RTXT_Water_Center.Visible = UseWall2
@@ -220,6 +221,7 @@ Partial Public Class DeepMainElegant
         MyBackUp.BackUpProject(Project3D, 11, Nothing)
         Dim MyDialog As New SoilData(nDesignSection, 1, False)
         MyDialog.ShowDialog()
+        MyDialog.Dispose()
         Try
             Update_TreeALL(TREE_ALL, False, 2, True)
         Catch ex As Exception
