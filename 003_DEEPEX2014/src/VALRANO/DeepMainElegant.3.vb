@@ -42,7 +42,7 @@ Partial Public Class DeepMainElegant
 
 
             ' When the parent was edited, the current section gets the same friction type too. Any
-            ' exception in this copy is caught and dropped, so the parent keeps its change even if
+            ' exception in this copy is caught and reported, so the parent keeps its change even if
             ' this loop stops partway.
             If var_nDesignSection <> ModMain.nDesignSection Then
 
@@ -54,7 +54,7 @@ Partial Public Class DeepMainElegant
 
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message, vbExclamation)
         End Try
 
         ' Links are examined from the section that was actually edited, which is the parent when
