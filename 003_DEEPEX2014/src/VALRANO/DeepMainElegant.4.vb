@@ -86,7 +86,7 @@ Partial Public Class DeepMainElegant
 
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, vbOKOnly, MyProgName + ": Error")
         End Try
         ' These calls sit after the Try, so links are re-examined and views refreshed even when
         ' applying the limit throws.
@@ -134,14 +134,14 @@ Partial Public Class DeepMainElegant
             DeepCommandCenter.ApplyCantileverShearLimitValue(Project3D.DesignSections(nDS), val, startstage, endstage, nwallselected)
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, vbOKOnly, MyProgName + ": Error")
         End Try
 
     End Sub
 
     Private Sub CHK_UNDO_DISABLE_CheckedChanged(sender As Object, e As EventArgs) Handles CHK_UNDO_DISABLE.Click
-        ' Backups are active exactly while this box is checked.
-        MyBackUp.IsActive = CHK_UNDO_DISABLE.Checked
+        ' Backups are active exactly while this box is cleared.
+        MyBackUp.IsActive = Not CHK_UNDO_DISABLE.Checked
     End Sub
 
 
@@ -291,7 +291,10 @@ Partial Public Class DeepMainElegant
                 Dim M As New FRM_GenericInput("Min wall EL", "Adjust wall segments above EL", CStr(levtoadjust))
                 M.ShowDialog()
                 If M.getValue <> "" Then
-                    levtoadjust = CDbl(M.getValue)
+                    If Not Double.TryParse(M.getValue, levtoadjust) Then
+                        MsgBox("Invalid elevation", vbOKOnly, MyProgName + ": Error")
+                        Exit Sub
+                    End If
                 End If
             End If
         End If
@@ -367,7 +370,7 @@ Partial Public Class DeepMainElegant
             refreshViews()
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, vbOKOnly, MyProgName + ": Error")
         End Try
     End Sub
 
@@ -393,10 +396,13 @@ Partial Public Class DeepMainElegant
 
         MyBackUp.BackUpProject(Project3D, 28, Nothing)
         Dim M As New FRM_GenericInput("Min offset from top", "Depth to top of walls to remove anchors", CStr(defminoffset))
-        M.ShowDialog()
+        If M.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
         Dim myminoffgine As String = M.getValue
         If myminoffgine <> "" Then
-            minoffset = CDbl(myminoffgine)
+            If Not Double.TryParse(myminoffgine, minoffset) Then
+                MsgBox("Invalid offset", vbOKOnly, MyProgName + ": Error")
+                Exit Sub
+            End If
         End If
 
 
