@@ -436,7 +436,7 @@ Partial Public Class DeepMainElegant
             ' Same single-tab rule as the plan tab, keyed on the caption "Top view".
             For Each TB As TabPage In Me.TabControlDesignSection.TabPages
                 If TB.Text = "Top view" Then
-                    TB.Focus()
+                    TabControlDesignSection.SelectTab(TB)
                     Exit Sub
                 End If
             Next
@@ -465,7 +465,7 @@ Partial Public Class DeepMainElegant
         ' the method returns without creating another.
         For Each TB As TabPage In Me.TabControlDesignSection.TabPages
             If TB.Text = "Project Plan" Then
-                TB.Focus()
+                TabControlDesignSection.SelectTab(TB)
                 Exit Sub
             End If
         Next
