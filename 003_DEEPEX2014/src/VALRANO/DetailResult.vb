@@ -38,6 +38,9 @@ Public Class DetailResult
         End If
     End Sub
     Public Function count() As Integer
+        If details Is Nothing Then
+            Return 0
+        End If
         Return details.Length
     End Function
 End Class
