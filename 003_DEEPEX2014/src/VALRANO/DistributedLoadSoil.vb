@@ -126,7 +126,7 @@ Friend Class DistributedLoadSoil
                     ' An edge matches when its slope and intercept agree with the load line within
                     ' 1e-5. The bounds checks below then keep only edges lying within the load's
                     ' extent.
-                    If Math.Abs(rdt - rdx) <= 10 ^ -5 And Math.Abs(rd0t - rd0) <= 10 ^ -5 Then
+                    If (Math.Abs(rdt - rdx) <= 10 ^ -5 And Math.Abs(rd0t - rd0) <= 10 ^ -5) Or (surc.x(1) = surc.x(0) And Math.Abs(x0 - surc.x(0)) <= 10 ^ -5 And Math.Abs(x1 - surc.x(0)) <= 10 ^ -5) Then
                         If (Math.Min(x0, x1) - Math.Min(surc.x(0), surc.x(1))) >= -10 ^ -5 And (Math.Max(x0, x1) - Math.Max(surc.x(0), surc.x(1))) <= 10 ^ -5 Then
                             If (Math.Min(z0, z1) - Math.Min(surc.z(0, stg), surc.z(1, stg))) >= -10 ^ -5 And (Math.Max(z0, z1) - Math.Max(surc.z(0, stg), surc.z(1, stg))) <= 10 ^ -5 Then
                                 ' An edge shared by two triangles is written only for the first
