@@ -43,6 +43,7 @@ Public Class ESTform_EvcNspt
         LAB_S1.Text = Project3D.GeneralInfo.UnitS
         ' The unit is appended to the designer title, for example "Eload(" & UnitS & ")".
         Me.CorrelationValuePicker1.YAxisTitle = Me.CorrelationValuePicker1.YAxisTitle & "(" & Project3D.GeneralInfo.UnitS & ")"
+        Me.nPoisson = v
         Try
             Call UpdateSelector(Project3D.GeneralInfo.UnitSystem)
         Catch ex As Exception
