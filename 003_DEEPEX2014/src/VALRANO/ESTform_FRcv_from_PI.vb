@@ -218,7 +218,7 @@ Public Class ESTform_FRcv_from_PI
 
   End Sub
 
-  Private Sub TXT_PAR_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles TXT_FRcv.Validating
+  Private Sub TXT_PAR_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles TXT_PI.Validating
     Try
       ValidateNumber(sender)
       Dim val As Double = CDbl(sender.text)
