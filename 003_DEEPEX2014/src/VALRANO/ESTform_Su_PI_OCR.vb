@@ -78,7 +78,7 @@ Public Class ESTform_Su_PI_OCR
 
     ''' <summary>
     ''' Double division does not throw, so an SVE of 0 gives Infinity or NaN here rather than
-    ''' reaching the Catch.
+    ''' reaching the Catch; such a ratio is set to 0 instead.
     ''' </summary>
     Private Sub UpdateForm(MyPIindex As Double, MyOCR As Double, MySU As Double, MySVE As Double)
 
@@ -89,6 +89,7 @@ Public Class ESTform_Su_PI_OCR
 
         Try
             Me.RATIO = Math.Round(MySU / MySVE, 2)
+            If Double.IsNaN(Me.RATIO) OrElse Double.IsInfinity(Me.RATIO) Then Me.RATIO = 0
         Catch ex As Exception
             Me.RATIO = 0
 
