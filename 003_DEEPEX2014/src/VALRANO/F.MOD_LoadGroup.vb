@@ -61,6 +61,7 @@ Public Module MOD_LoadGroup
             MyLoads(0).SetActiveState(True)
             MyLoads(0).SetLoadsStages(0, 1.0)
             MyLoads(0).x = X
+            MyLoads(0).y = Y
             MyLoads(0).z = Z
         End Sub
 
@@ -477,7 +478,7 @@ Public Module MOD_LoadGroup
             On Error Resume Next
             ' add stage inside Loads
             '---------------------------------
-            If IsNothing(MyLoads) = False Then
+            If IsNothing(MyLoads) = False AndAlso MyLoads.Count > 0 Then
                 Dim i, n As Integer
                 n = MyLoads.Count - 1
                 For i = 0 To n
@@ -715,6 +716,7 @@ ByVal MyI As ProjectInformation, ByVal SCLLOAD As Double, ByRef ShowTransparentB
 
                     Dim AngleLatAxial As Double
                     AngleLatAxial = FindAnglefromX(0, TotalLoadZcomp(MyStage), 0, 0)
+                    MyLoad = Math.Abs(TotalLoadZcomp(MyStage))
                     DrawLeader(g, MyX, MyY, MyLoad * SCL_Load_Pile, AngleLatAxial, StepLeader, 0, CStr(MyLoad) + " " + MyI.UnitF, MyPen, MyFont)
                     AnglePipe = 0.0#
                     ' need also to show  the horizontal curved arrow
@@ -734,6 +736,8 @@ ByVal MyI As ProjectInformation, ByVal SCLLOAD As Double, ByRef ShowTransparentB
                 DrawMark(g, MyX, MyY, MyLEADERdatag)
 
             End With
+            MyPen.Dispose()
+            MyBrush.Dispose()
         End Sub
 
         Public Sub Draw(ByRef g As Graphics, ByVal MyStage As Integer, ByVal Xo As Integer, Yo As Integer, ByRef MyG As GraphSetting,
@@ -933,6 +937,9 @@ ByVal MyI As ProjectInformation, ByVal SCLLOAD As Double, ByRef ShowTransparentB
             ElseIf TotalLoadMx(MyN) < 0.0# Then
                 DrawLeaderAngle(g, MyX, MyY, 0, Math.PI / 4, 2, 10, l, V, MyColor, MyF)
             End If
+            MyPen.Dispose()
+            MyBrush.Dispose()
+            MyLEADERdatag.MyPen.Dispose()
 
         End Sub
         Public Sub SetActive(val As Boolean, i1 As Integer, i2 As Integer)
