@@ -320,7 +320,7 @@ Class FEPile
         If Not Me.Active Then
             Me.deactivateElements(outputFile)
             Me.deactivatenodes(outputFile)
-        Else
+        ElseIf Me.nodeWall IsNot Nothing Then
 
             If Me.isrotationfixed Then
                 ' Ties the last pile node to the wall node on every active stage. DOF 3 is listed
@@ -478,7 +478,7 @@ Class FEPile
         If Math.Round(y1, 4) > Math.Round(y2, 4) Then
             ytol = -0.01
         End If
-        If Math.Round(y1, 4) > Math.Round(y2, 4) Then
+        If Math.Round(y1, 4) < Math.Round(y2, 4) Then
             ytol = 0.01
         End If
         xmax = Math.Max(xtol + x1, x2)
