@@ -340,7 +340,7 @@ Class FE_slabFooting
         If rigidBaseConnection Then
             For n As Integer = 0 To soilnodes.Count - 1
                 If soilnodes(n).active Then
-                    outputfile.WriteLine("equalDof " & slabnodes(n + 1).id & " " & soilnodes(n).id & " 2")
+                    outputfile.WriteLine("equalDof " & slabnodes(n).id & " " & soilnodes(n).id & " 2")
                 End If
             Next
         End If
