@@ -38,7 +38,7 @@ Public Class FEsurfaces
     ''' present is ignored, so no duplicate vertex is created.
     ''' </summary>
     Public Sub addPointAndPosition(ByVal xo As Double, ByVal yL As Double, ByVal yR As Double)
-        For i = 0 To x.Count - 1
+        For i = 0 To x.Count - 2
             If xo = x(i) Then Exit Sub
             If xo = x(i + 1) Then Exit Sub
             If (xo > x(i) And xo < x(i + 1)) Then
@@ -59,14 +59,13 @@ Public Class FEsurfaces
     Public Sub addPointAndPositionKeepTop(xo, yL, yR)
     End Sub
     Public Sub addPointAndPosition(ByVal xo As Double)
-        For i = 0 To x.Count - 1
+        For i = 0 To x.Count - 2
             If xo = x(i) Then Exit Sub
             If xo = x(i + 1) Then Exit Sub
             If (xo > x(i) And xo < x(i + 1)) Then
-                ' The new vertex takes the mean of the two segment end levels on both sides, not a
-                ' value interpolated at xo. For example yR(i)=2 and yL(i+1)=4 give 3 wherever xo
-                ' falls.
-                Dim yMid As Double = (yR(i) + yL(i + 1)) / 2
+                ' The new vertex takes the level interpolated at xo along the segment on both sides.
+                ' For example yR(i)=2 and yL(i+1)=4 give 3 when xo is at the midpoint.
+                Dim yMid As Double = yR(i) + (yL(i + 1) - yR(i)) * (xo - x(i)) / (x(i + 1) - x(i))
                 x.Insert(i + 1, xo)
                 yL.Insert(i + 1, yMid)
                 yR.Insert(i + 1, yMid)
@@ -421,11 +420,11 @@ Public Class FEsurfaces
         Next
 
         Xlist.Add(xmax)
-        ' The polygon is closed one unit under the lowest surface level instead of at ModelBot.
-        Ylist.Add(ymin - 1)
+        ' The polygon is closed at ModelBot, as in isBellowOrOnSurface_Raycast.
+        ymin = Me.ModelBot
+        Ylist.Add(ymin)
         Xlist.Add(xmin)
-        Ylist.Add(ymin - 1)
-        ymin = ymin - 1
+        Ylist.Add(ymin)
         n = Math.Min(Xlist.Count, Ylist.Count)
 
 
@@ -649,10 +648,10 @@ Public Class FEsurfaces
             yt2 = surface.getY(xi, 1)
 
             ' Close means within 5% of DistMax. Example: DistMax 10 gives 0.5, and a gap of 0.3
-            ' gives an element size of 0.45. Both branches size from the left-level gap.
+            ' gives an element size of 0.45. Each branch sizes from the gap it tests.
             If Math.Abs(yt1 - yt2) <= 0.05 * DistMax And Math.Round(Math.Abs(yt1 - yt2), 7) > 0 Then
                 Me.xmeshi = xi
-                Me.CorrectedMesh = 1.5 * Math.Abs(yi1 - yi2)
+                Me.CorrectedMesh = 1.5 * Math.Abs(yt1 - yt2)
                 Me.hascorectedMesh = True
                 Corr = True
                 Exit For
