@@ -279,7 +279,8 @@ Public Class FRM_3DPointLoads
                 Else
                     'This redim the Utemp
                     Try
-                        PointLoad_Delete(Utemp, c)
+                        PointLoad_Delete(Utemp, i)
+                        LST.Items.RemoveAt(i)
                     Catch ex As Exception
                     End Try
                 End If
