@@ -409,7 +409,7 @@ Partial Public Class FRM_3DSurface
         If LIndex = Ngroups Then
             S3D.RemoveAt(LIndex)
             LST.Items.RemoveAt(LIndex)
-            Array_RemoveItem(iSurOriginal, Ngroups - 1)
+            Array_RemoveItem(iSurOriginal, Ngroups)
 
         Else
             ' S3D, LST and iSurOriginal are removed at the same index so they stay aligned.
@@ -431,7 +431,7 @@ Partial Public Class FRM_3DSurface
         C.Color = BTNColor.BackColor
         C.ShowDialog()
         BTNColor.BackColor = C.Color
-        S3D(LIndex).MyColor = BTNColor.BackColor
+        If LIndex >= 0 Then S3D(LIndex).MyColor = BTNColor.BackColor
     End Sub
 
     Private Sub BTNOk_Click(sender As System.Object, e As System.EventArgs) Handles BTNOk.Click
