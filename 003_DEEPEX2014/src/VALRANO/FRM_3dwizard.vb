@@ -7,9 +7,9 @@ Partial Public Class FRM_3Dwizard
         Try
             Dim i As Integer = CBX_Per.SelectedIndex
 
-            ' Index 0 and no selection (-1) both return here, so the coordinate boxes keep their
-            ' current values for those entries.
-            If i < 1 Then Exit Sub
+            ' No selection (-1) returns here, so the coordinate boxes keep their
+            ' current values in that case.
+            If i < 0 Then Exit Sub
             Dim p As Perimeter3D = P3.Perimeters3D(i)
             ' Perimeters flagged IsVAR take their first node from NODES_VAR, whose Z holds several
             ' values; only Z(0) is shown.
@@ -65,11 +65,9 @@ Partial Public Class FRM_3Dwizard
         Dim iRet As Boolean = IsNumeric(s)
         If Not iRet Then Throw New Exception("Enter a numeric value")
         If iRet Then
-            ' CLng rounds to the nearest whole number before the sign test, so "-0.4" becomes 0
-            ' and passes. A value beyond the Long range throws, and the calling handler shows that
-            ' message.
+            ' A value beyond the Long range throws, and the calling handler shows that message.
             Dim res As Long = CLng(sender.Text)
-            If res < 0 Then Throw New Exception("Enter a positive value")
+            If CDbl(sender.Text) < 0 Then Throw New Exception("Enter a positive value")
         End If
     End Sub
     Private Sub ValidateNumber(ByVal sender)
@@ -631,8 +629,8 @@ L0:
 
         End If
 
-        ' The list needs at least one entry, because selecting index 0 in an empty combo throws.
-        C.SelectedIndex = 0
+        ' Index 0 is selected only when the list has an entry, because selecting it in an empty combo throws.
+        If C.Items.Count > 0 Then C.SelectedIndex = 0
 
     End Sub
 
