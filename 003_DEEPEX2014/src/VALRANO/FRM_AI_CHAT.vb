@@ -321,12 +321,15 @@ Public Class FRM_AI_CHAT
 
                 ' Extract and handle the "designSectionDetails" array
                 Dim designSectionDetailsArray As JArray = parsedMessage("designSections")
-                ' GenerateWallMessageFromJson throws on any missing key. The Try then drops that
-                ' section and every later one but keeps the text already added.
+                ' GenerateWallMessageFromJson throws on any missing key. The inner Try then drops
+                ' only that section and keeps the other sections.
                 For Each designSectionDetails As JObject In designSectionDetailsArray
+                    Try
+                        Dim structuredMessageWallRecomendation As String = GenerateWallMessageFromJson(designSectionDetails)
+                        displayMessage &= structuredMessageWallRecomendation & vbNewLine & vbNewLine
+                    Catch ex As Exception
 
-                    Dim structuredMessageWallRecomendation As String = GenerateWallMessageFromJson(designSectionDetails)
-                    displayMessage &= structuredMessageWallRecomendation & vbNewLine & vbNewLine
+                    End Try
                 Next
             Catch ex As Exception
 
@@ -398,25 +401,25 @@ Public Class FRM_AI_CHAT
         Next
         Dim specials As String = ""
 
-        If Jaray("designSectionDetails")("specialStructuralElements")("tiedowns")("present").ToString = "false" Then
+        If Jaray("designSectionDetails")("specialStructuralElements")("tiedowns")("present").ToString.ToLower = "true" Then
             specials &= "tiedowns,"
         End If
 
-        If Jaray("designSectionDetails")("specialStructuralElements")("pilesOnSlab")("present").ToString = "false" Then
+        If Jaray("designSectionDetails")("specialStructuralElements")("pilesOnSlab")("present").ToString.ToLower = "true" Then
             specials &= "Piles On Slab,"
         End If
-        If Jaray("designSectionDetails")("specialStructuralElements")("pileElementsInSoil")("present").ToString = "false" Then
+        If Jaray("designSectionDetails")("specialStructuralElements")("pileElementsInSoil")("present").ToString.ToLower = "true" Then
             specials &= "Pile Elements In Soil,"
         End If
 
-        If Jaray("designSectionDetails")("specialStructuralElements")("soilNails")("present").ToString = "false" Then
+        If Jaray("designSectionDetails")("specialStructuralElements")("soilNails")("present").ToString.ToLower = "true" Then
             specials &= "Soil Nails,"
         End If
-        If Jaray("designSectionDetails")("specialStructuralElements")("rockBolts")("present").ToString = "false" Then
+        If Jaray("designSectionDetails")("specialStructuralElements")("rockBolts")("present").ToString.ToLower = "true" Then
             specials &= "Rock Bolts,"
         End If
 
-        If Jaray("designSectionDetails")("specialStructuralElements")("soilImprovement")("present").ToString = "false" Then
+        If Jaray("designSectionDetails")("specialStructuralElements")("soilImprovement")("present").ToString.ToLower = "true" Then
             specials &= "Soil Improvement,"
         End If
 
@@ -560,6 +563,9 @@ Public Class FRM_AI_CHAT
 
         ' This also removes the designer templates IconAI and IconUser from their panels. From
         ' then on they serve only as prototypes whose image, size and anchor are copied.
+        DisposeIcons(Panel2)
+        DisposeIcons(Panel10)
+        Icons.Clear()
         Panel2.Controls.Clear()
         Panel10.Controls.Clear()
         iconindex = 0
@@ -567,6 +573,16 @@ Public Class FRM_AI_CHAT
             DisplayPictures(msg)
         Next
 
+    End Sub
+
+    Private Sub DisposeIcons(ByVal pnl As Control)
+        For i As Integer = pnl.Controls.Count - 1 To 0 Step -1
+            Dim c As Control = pnl.Controls(i)
+            If c IsNot IconAI AndAlso c IsNot IconUser Then
+                MessageTooltip.SetToolTip(c, Nothing)
+                c.Dispose()
+            End If
+        Next
     End Sub
 
     Private Sub DisplayPictures(ByVal msg As MOD_AI_Chat_Client.GPT_Message)
@@ -746,7 +762,7 @@ Public Class FRM_AI_CHAT
         ' Maps the scrollbar value linearly onto a character index. For example, 4000 characters
         ' give Maximum = 4001 / 40 ≈ 100. Value 50 then gives 3999 × 50 / 100 = 1999.5, which the
         ' Integer conversion rounds to 2000.
-        Dim nselection As Integer = ((txtChat.Text.Count - 1) * VScrollBar1.Value) / VScrollBar1.Maximum
+        Dim nselection As Integer = If(VScrollBar1.Maximum > 0, ((txtChat.Text.Count - 1) * VScrollBar1.Value) / VScrollBar1.Maximum, 0)
         txtChat.SelectionStart = nselection  ' Set the cursor position to the end of the text
         txtChat.ScrollToCaret()
         SelectCHat()
@@ -829,6 +845,7 @@ Public Class FRM_AI_CHAT
 
                 If controller.MessageAbort Then
                     controller.MessageAbort = False
+                    waitForTheMessage = False
                     AssistandAppendMessage("assistant", "There might be a connection issue. Could you please rephrase or ask again?", DateTime.Now)
                     Exit For
                 End If
@@ -869,13 +886,15 @@ Public Class FRM_AI_CHAT
         Me.Refresh()
     End Sub
     ''' <summary>
-    ''' This clears txtInput. Every redraw, resize and transcript click therefore discards text the
-    ''' user has typed but not sent.
+    ''' This clears only the placeholder from txtInput, so text the user has typed but not sent is
+    ''' kept across redraws, resizes and transcript clicks.
     ''' </summary>
     Private Sub SelectCHat()
         ' Set focus on text box process
-        txtInput.Text = ""
-        txtInput.SelectionStart = 0
+        If txtInput.Text = "Write Message ..." Or txtInput.Text = "Message RenveVo assistant" Then
+            txtInput.Text = ""
+        End If
+        txtInput.SelectionStart = txtInput.Text.Length
         txtInput.Select()
     End Sub
     Private Sub txtChat_TextChanged(sender As Object, e As EventArgs) Handles txtChat.Click
@@ -1007,7 +1026,7 @@ Public Class FRM_AI_CHAT
             Dim toremove = -1
             For I As Integer = 0 To v.Count - 1 Step 1
                 If v(I).ToLower.StartsWith("with .") Then
-                    v(I) = TrimWithText(v(I), removedText)
+                    v(I) = TrimWithText(" " & v(I), removedText)
                     toremove = I
                     isAfterCreateNew = True
                     Exit For
