@@ -84,8 +84,9 @@ Public Class FRM_BearingPlates
             If MySS1 Is Nothing OrElse MySS1.Count = 0 Then
 
             Else
-                Me.Rbtn_Conc.Checked = MySS1(0).IsConcrete
-                If MySS1(0).IsConcrete Then
+                Dim nSel As Integer = Math.Max(LST_BPlates.SelectedIndex, 0)
+                Me.Rbtn_Conc.Checked = MySS1(nSel).IsConcrete
+                If MySS1(nSel).IsConcrete Then
                     Panel3.Visible = True
                     Panel4.Visible = True
                     Panel2.Visible = False
@@ -408,7 +409,7 @@ Public Class FRM_BearingPlates
                 If isNum Then
                     'Throws an exception if not positive number
                     Dim result As Long = sender.Text
-                    If result < 0 Then
+                    If CDbl(s) < 0 Then
                         Throw New Exception("Enter a positive value")
                     End If
                 End If
@@ -489,6 +490,7 @@ Public Class FRM_BearingPlates
         Dim sNew As String
         sNew = sender.text
         Dim n As Integer = LST_BPlates.SelectedIndex
+        If n < 0 Then Exit Sub
         MySS1(n).B = sender.Text
 
     End Sub
@@ -612,6 +614,7 @@ Public Class FRM_BearingPlates
     ''' </summary>
     Private Sub Rbtn_Steel_Strip_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles Rbtn_Conc.Click
         Dim n As Integer = LST_BPlates.SelectedIndex
+        If n < 0 Then Exit Sub
         If Me.Rbtn_Conc.Checked Then
             MySS1(n).IsConcrete = True
             Panel2.Visible = False
@@ -627,6 +630,7 @@ Public Class FRM_BearingPlates
     End Sub
     Private Sub Rbtn_Steel_Grid_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles Rbtn_Steel.Click
         Dim n As Integer = LST_BPlates.SelectedIndex
+        If n < 0 Then Exit Sub
         If Me.Rbtn_Steel.Checked Then
             MySS1(n).IsConcrete = False
             Panel2.Visible = True
