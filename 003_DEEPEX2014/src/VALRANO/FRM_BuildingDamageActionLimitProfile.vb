@@ -169,6 +169,7 @@ Public Class FRM_BuildingDamageActionLimitProfile
         Dim iC As Integer = e.ColumnIndex
         If Not iC = 2 Then Exit Sub
         Dim iR As Integer = e.RowIndex
+        If iR < 0 Then Exit Sub
 
         Dim dlg1 As New ColorDialog
         dlg1.Color = DGV_BASICS.Item(2, iR).Style.BackColor
