@@ -65,10 +65,10 @@ Public Class FRM_Coordinates
     Friend Sub New(ByRef Xpp As Double, ByRef Ypp As Double, EnableX As Boolean)
         InitializeComponent()
         InitFormLocale()
-        MyXmin = 1000000000.0
-        MyXmax = -1000000000.0
-        MyZmin = 1000000000.0
+        MyXmin = -1000000000.0
+        MyXmax = 1000000000.0
         MyZmin = -1000000000.0
+        MyZmax = 1000000000.0
         MyP.X = Xpp
         MyP.Y = Ypp
 
@@ -157,8 +157,8 @@ Public Class FRM_Coordinates
         Dim MsgResult As Integer
         Dim msg As String
 
-        ' GetValues is set before the reset prompt, so Cancel on that prompt still returns the
-        ' edited values; only the calculated flags stay untouched.
+        ' GetValues is set before the reset prompt; Cancel on that prompt clears it again and
+        ' closes the dialog, so neither the values nor the calculated flags change.
         GetValues = True
         MyP1.X = CDbl(Me.TXT_X.Text)
         MyP1.Y = CDbl(Me.TXT_Z.Text)
@@ -185,7 +185,9 @@ Public Class FRM_Coordinates
             Else
                 MyP1.X = CDbl(Me.TXT_X.Text)
                 MyP1.Y = CDbl(Me.TXT_Z.Text)
-
+                GetValues = False
+                Me.Hide()
+                Exit Sub
             End If
         End If
 
