@@ -144,7 +144,7 @@ Partial Public Class FRM_DrawPlanNew
             Me.Refresh()
         ElseIf e.KeyCode = Keys.Oemcomma Then  'Comma Key
 
-            If coordinatesSelection > 3 Then
+            If coordinatesSelection < 2 Then
                 coordinatesSelection += 1
             Else
                 coordinatesSelection = 0
@@ -331,7 +331,7 @@ Partial Public Class FRM_DrawPlanNew
     End Sub
 
     Private Sub CNTM_SUB_Genarate3D_Click(sender As Object, e As EventArgs) Handles CNTM_SUB_Genarate3D.Click
-        ' Any exception ends the action silently. UpdateTBCStages and Invalidate then do not run.
+        ' Any exception ends the action with a message. UpdateTBCStages and Invalidate then do not run.
         Try
 
             Dim FlagBasicOptionChck As Boolean = Project3D.AddStructureStation
@@ -345,7 +345,7 @@ Partial Public Class FRM_DrawPlanNew
             Me.ParentForm.Invalidate()
 
         Catch ex As Exception
-
+            MsgBox("3D generation failed: " & ex.Message, vbOKOnly, MyProgName & ": Error")
         End Try
     End Sub
 
@@ -429,7 +429,7 @@ Partial Public Class FRM_DrawPlanNew
             Me.ParentForm.Invalidate()
 
         Catch ex As Exception
-
+            MsgBox("Station excavation generation failed: " & ex.Message, vbOKOnly, MyProgName & ": Error")
         End Try
     End Sub
 
@@ -531,6 +531,9 @@ Partial Public Class FRM_DrawPlanNew
                 ' A negative value from the list dialog aborts before any model change.
                 If frmWall.val < 0 Then Exit Sub 'if operation is invalid
                 wallPerimIndx = frmWall.val
+            Else
+                MsgBox("Tunnel could not be connected to wall perimeter", vbOKOnly, MyProgName & "Operation completed")
+                Exit Sub
             End If
 
             ' AdjustTunnel3DforIntersectionWithWall fills this list with the affected wall segment
