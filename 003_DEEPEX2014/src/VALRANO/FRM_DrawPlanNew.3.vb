@@ -54,11 +54,15 @@ Partial Public Class FRM_DrawPlanNew
                 If res.calculationfailed = False Then
                     Project3D.SubwayLines(currentSubwayLineIndx) = res.subwayalignmentB
                     currentContext = BufferedGraphicsManager.Current
-                    Dim buffGraph As BufferedGraphics = currentContext.Allocate(Me.CreateGraphics(), Me.DisplayRectangle)
+                    Dim ctrlGraph As Graphics = Me.CreateGraphics()
+                    Dim buffGraph As BufferedGraphics = currentContext.Allocate(ctrlGraph, Me.DisplayRectangle)
                     Dim g As Graphics = buffGraph.Graphics
                     Dim myPen As New Pen(Color.Teal, 3)
 
                     Project3D.SubwayLines(currentSubwayLineIndx).Draw(g, myG, myPen, -1, MyXo, MyYo)
+                    myPen.Dispose()
+                    buffGraph.Dispose()
+                    ctrlGraph.Dispose()
                     Me.Update()
                 End If
             End If
@@ -284,7 +288,7 @@ Partial Public Class FRM_DrawPlanNew
 
             Try
 
-                Dim vertind As Integer = TBC_Stages.TabPages.Count - 1
+                Dim vertind As Integer = TBC_Stages.TabPages.Count
 
                 Dim MAXI As Integer = P3.MaxNumberOfStages()
                 ' Tabs below vertind are renamed to their position. From vertind up to
@@ -473,11 +477,15 @@ Partial Public Class FRM_DrawPlanNew
 
         g.ShowDialog()
 
-        ' An empty entry cancels. CDbl throws on text that is not a number.
+        ' An empty entry or text that is not a number cancels.
         If g.getValue = "" Then
             Exit Sub
         End If
-        z = CDbl(g.getValue)
+        Try
+            z = CDbl(g.getValue)
+        Catch ex As InvalidCastException
+            Exit Sub
+        End Try
 
         Project3D.Perimeters3D(SEL_i).SetElevationForAllNodes(z, Project3D)
         Project3D.update3DFEM(FRM_DrawPlanNew.SEL_ITEM_TOPOGRAPH)
