@@ -209,6 +209,7 @@ Partial Public Class FRM_DrawPlanNew
                                                 End If
                                             Next
                                         End If
+                                        If SLAB.getValue <> "" Then
                                         If SlbIDX < 0 Then
                                             P3.AddNewSlabSection(MyThick)
                                             SlbIDX = P3.Slabs.GetUpperBound(0)
@@ -245,6 +246,7 @@ Partial Public Class FRM_DrawPlanNew
                                                 Dim ConfigType As Integer = SECSEL.ConfigType
                                                 WizardDeepEX3D.GenerateLateralBracingBetweenStrutRange3D(P3.StageNumber, I0 + 1, I1, P3, SlbIDX, valSlabDepth, ConfigType)
                                             End If
+                                        End If
                                         End If
                                     End If
 
@@ -312,12 +314,12 @@ Partial Public Class FRM_DrawPlanNew
                 Next
             Case 1
                 Dim FRM = New FRM_SelectFromList(eLABNAMES, 0, "Select base slab to generate basement walls")
-                If FRM.val < 0 Then Exit Sub
+                If FRM.val < 0 OrElse FRM.val >= A0.Count - 1 Then Exit Sub
                 ' The base slab is the chosen entry, and the slab above it is the next entry in
                 ' elevation order.
                 Dim SlabID As Integer = A0(FRM.val)
                 Dim SlabID2 As Integer = A0(FRM.val + 1)
-                Dim upActiveStage = P3.Slabs3D(SlabID).GetFirstActive
+                Dim upActiveStage = P3.Slabs3D(SlabID2).GetFirstActive
                 Dim PreFi As String = Chr(65 + A0.Count - FRM.val)
                 Dim mylist As List(Of BasementWall) = GenerateBasementWallsForLine(s, P3.Slabs3D(SlabID), P3.Slabs3D(SlabID2), P3, PreFi, upActiveStage)
                 P3.BasementWalls.AddRange(mylist)
@@ -376,8 +378,8 @@ Partial Public Class FRM_DrawPlanNew
             ' When the line closes on itself in plan, the last and first walls are linked as well.
             If Mod_Math.NodesMatchPlan(s.PT(0), s.PT(s.PT.GetUpperBound(0)), True) Then
                 IDVAL = myList.Count - 1
-                myList(IDVAL).N1 = myList(0).N1.Clone(False)
-                myList(IDVAL).N2 = myList(0).N2.Clone(False)
+                myList(IDVAL).N2.X = myList(0).N1.X
+                myList(IDVAL).N2.Y = myList(0).N1.Y
                 myList(0).ConnectionStart.ConnectionItemType = ModelTypes3D.BasementWall
                 myList(0).ConnectionStart.ConnectionItemTag = myList(IDVAL).TAG
                 myList(0).ConnectionEnd.FixityType = 0
