@@ -132,6 +132,7 @@ Public Class FRM_EditLineLoad
             Me.ShowDialog()
             If GetValues Then
                 GetLineLoadForm(.DesignSections(nSectionCur).LineLoads(MyCurrentLP), MyStage, Project3D)
+                UpdateBitmapsNow(.DesignSections, False, nSectionCur)
                 ExamineAllLinks(nSectionCur, .DesignSections)
             End If
         End With
@@ -178,7 +179,7 @@ Public Class FRM_EditLineLoad
 
             With Project3D
                 With Project3D.DesignSections(nSectionCur)
-                    If .MyWall(MyLD.WallIndex).UseRT_Wall Then
+                    If MyLD.WallIndex >= 0 AndAlso .MyWall(MyLD.WallIndex).UseRT_Wall Then
                         If MyLD.IsOnWall Then
                             Find_RT_Xlimits_AtEL(.RT_Wal(MyLD.WallIndex), Z, MyXmin, MyXmax)
                         End If
@@ -347,7 +348,6 @@ Public Class FRM_EditLineLoad
             Else
                 GetValues = True
             End If
-            UpdateBitmapsNow(.DesignSections, False, nSectionCur)
             ExamineAllLinks(nSectionCur, .DesignSections)
         End With
         ' Hiding a modal form ends ShowDialog, so the constructor resumes after 644.
