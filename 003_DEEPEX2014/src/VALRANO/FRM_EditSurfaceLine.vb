@@ -291,10 +291,12 @@ Public Class FRM_EditSurfaceLine
         End If
         GRB_Properties.Visible = False
         GRB_Parameters.Visible = False
+        SurTemp = New SurfaceLine
+        SurTemp.Copy(SLINE, SurTemp)
         Update_GRID(SLINE)
         ShowDialog()
-        ' Points are read straight into SLINE.PT. There is no copy, OCR, parameter grid or sort
-        ' prompt here.
+        ' Points are read straight into SLINE.PT; SurTemp only serves Move and Insert. There is no
+        ' OCR, parameter grid or sort prompt here.
         If GetVals Then GetGrid(SLINE.PT)
     End Sub
 
@@ -337,7 +339,7 @@ Public Class FRM_EditSurfaceLine
 
     Private Sub Update_GRIDPROP(ByRef PS As SurfaceLine)
         Dim i As Integer
-        Dim row() As String
+        Dim row(0) As String
         If PS.ParametersUsed = 0 Then
             ' Column 2 is removed before column 1 so that index 2 still exists. Removing 1 first
             ' would shift the old column 2 down to index 1, and RemoveAt(2) would then fail. The
@@ -404,6 +406,7 @@ Public Class FRM_EditSurfaceLine
     Private Sub DGR_L_UserDeletingRow(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewRowCancelEventArgs) Handles DGR_L.UserDeletingRow
         Dim i As Integer = DGR_L.CurrentCell.RowIndex
         Dim ntot As Integer = DGR_L.Rows.Count - 1
+        If DGR_L.Rows(ntot).IsNewRow Then ntot = ntot - 1
         Dim k As Integer
         Dim ans As String
         ' The first point is protected, and e.Cancel keeps the row in the grid.
@@ -441,8 +444,9 @@ Public Class FRM_EditSurfaceLine
         Dim ntot As Integer = DGR_L.Rows.Count - 1
         Dim x As Double
         Dim ans As String
+        If DGR_L.Rows(e.RowIndex).IsNewRow Then Exit Sub
         Try
-            x = CDbl(DGR_L.Item(iCol, iRow).Value)
+            x = CDbl(e.FormattedValue)
         Catch ex As Exception
             ans = ex.ToString
             MsgBox(ans, MsgBoxStyle.OkOnly, MyProgName & ": Value not acceptable")
@@ -478,6 +482,7 @@ Public Class FRM_EditSurfaceLine
     Private Sub BTN_MoveUp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTN_MoveUp.Click
         Try
             Dim dy As Double = CDbl(TXT_MoveUp.Text)
+            GetGrid(SurTemp.PT)
             ' The shift is applied to SurTemp and the grid is then rebuilt from it, so the grid
             ' shows SurTemp's points afterwards.
             SurTemp.Move(0, dy)
@@ -489,6 +494,7 @@ Public Class FRM_EditSurfaceLine
     Private Sub BTN_MoveDown_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTN_Move.Click
         Try
             Dim dy As Double = CDbl(TXT_MoveDown.Text)
+            GetGrid(SurTemp.PT)
             ' The entered value is negated. "2" lowers every elevation by 2, and a negative entry
             ' moves the line up.
             SurTemp.Move(0, -dy)
@@ -500,6 +506,7 @@ Public Class FRM_EditSurfaceLine
     Private Sub BTN_Insert_L_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTN_Insert_L.Click
         Try
             Dim i As Integer = DGR_L.CurrentRow.Index
+            GetGrid(SurTemp.PT)
             ' This needs a current row of at least 1 and at least three points. A current row
             ' without a matching point throws, and the exception is swallowed.
             If i >= 1 And SurTemp.PT.GetUpperBound(0) > 1 Then
@@ -550,15 +557,11 @@ Public Class FRM_EditSurfaceLine
     End Sub
 
     ''' <summary>
-    ''' The grid is cleared before the clipboard is read, so empty or invalid text leaves no points.
-    ''' Pasted points live only in the grid until OK reads them through GetGrid. Move and Insert
-    ''' rebuild the grid from SurTemp.
+    ''' The grid is cleared only when the first valid line is added, so empty or invalid text keeps
+    ''' the existing points. Pasted points live only in the grid until OK, Move or Insert reads them
+    ''' through GetGrid. Move and Insert rebuild the grid from SurTemp.
     ''' </summary>
     Private Sub btnPasteClipboard_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BTN_PasteFromClipboard.Click
-        ' Clear existing rows
-
-        DGR_L.Rows.Clear()
-
         ' Get text from clipboard
 
         Dim clipboardText As String = Clipboard.GetText()
@@ -589,6 +592,8 @@ Public Class FRM_EditSurfaceLine
                 ' TryParse follows the current culture. A line that fails is reported and skipped,
                 ' and the rest still load.
                 If Double.TryParse(columns(0), xValue) AndAlso Double.TryParse(columns(1), zValue) Then
+                    ' Clear existing rows
+                    If index = -1 Then DGR_L.Rows.Clear()
                     DGR_L.Rows.Add(New Object() {xValue, zValue})
                     ' index advances only for accepted lines, so PT labels stay consecutive when
                     ' bad lines are skipped.
