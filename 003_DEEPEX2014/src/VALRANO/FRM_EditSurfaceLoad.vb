@@ -52,7 +52,7 @@ Public Class FRM_EditSurfaceLoad
             TXT_Name.Text = MySD.Name
             LoadType.UpdateComboBox(CBX_LOAD_TYPE)
             'get limits for coordinates
-            Dim nWindex As Integer = .DesignSections(nSectionCur1).Surcharges(MyCurrentSP).WallIndex
+            Dim nWindex As Integer = .DesignSections(nSectionCur).Surcharges(MyCurrentSP).WallIndex
 
             ' On-wall load. The Z limits start from wall top minus wall length. They are then
             ' replaced by the element top and bottom for this stage, and if that call throws, the
