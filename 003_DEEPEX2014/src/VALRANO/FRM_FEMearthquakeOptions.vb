@@ -144,6 +144,7 @@ Public Class FRM_FEMearthquakeOptions
         Dim current_az, current_ax, idx As Integer
 
         myForm.ShowDialog()
+        myForm.Dispose()
 
         ' loadComboboxes clears the items, which resets both selections to -1, so they are saved
         ' first.
@@ -161,6 +162,7 @@ Public Class FRM_FEMearthquakeOptions
 
         idx = GetMyDSparent(Project3D.DesignSections, nDesignSection)
 
+        If CBX_accelerationX.SelectedIndex < 0 Then Exit Sub
         If CHK_multiply_ax.Checked Then
             TXT_pgaX.Text = CStr(Project3D.DesignSections(idx).Stages(Project3D.DesignSections(idx).StageCur).EQ_ax) & "g"
             TXT_scaleX.Text = Project3D.DesignSections(idx).Stages(Project3D.DesignSections(idx).StageCur).EQ_ax / Project3D.TimeHistoryMultipliers(CBX_accelerationX.SelectedIndex).getAmplitude
@@ -175,6 +177,7 @@ Public Class FRM_FEMearthquakeOptions
         Dim idx, current_az, current_ax As Integer
 
         myForm.ShowDialog()
+        myForm.Dispose()
 
         current_ax = CBX_accelerationX.SelectedIndex
         current_az = CBX_accelerationZ.SelectedIndex
@@ -189,6 +192,7 @@ Public Class FRM_FEMearthquakeOptions
         idx = GetMyDSparent(Project3D.DesignSections, nDesignSection)
 
 
+        If CBX_accelerationZ.SelectedIndex < 0 Then Exit Sub
         If CHK_multiply_az.Checked Then
             TXT_pgaZ.Text = CStr(Project3D.DesignSections(idx).Stages(Project3D.DesignSections(idx).StageCur).EQ_ay) & "g"
             TXT_scaleZ.Text = Project3D.DesignSections(idx).Stages(Project3D.DesignSections(idx).StageCur).EQ_ay / Project3D.TimeHistoryMultipliers(CBX_accelerationZ.SelectedIndex).getAmplitude
