@@ -19,11 +19,13 @@ Public Class FRM_GMAPtool
 
         Dim grTool = GMP.CreateGraphics
         ProjectPlanDraw.GenerateGMAPimage(Project3D, Project3D.StageNumber, MySite, GMP.Width, GMP.Height, dpfc, IsLatLongPos, MaxDist, GMP, grTool, True, MyZoomLev, ViewFiltrs, False, False)
+        grTool.Dispose()
         Timer1.Start()
 
         ' ShowDialog blocks here, so the constructor only returns once the timer or paint handler
         ' hides the form.
         Me.ShowDialog()
+        Timer1.Stop()
 
 
     End Sub
@@ -57,7 +59,7 @@ Public Class FRM_GMAPtool
 
     Private Sub GMapCtrl_Paint(sender As Object, e As PaintEventArgs) Handles GMP.Paint
         If TilesLoaded = True Then
-            ProjectPlanDraw.GenerateGMAPimage(Project3D, Project3D.StageNumber, MySite, GMP.Width, GMP.Height, dpfc, True, MyMaxDist, GMP, e.Graphics, False, MyZoomLev, MyViewFl, False, False)
+            ProjectPlanDraw.GenerateGMAPimage(Project3D, Project3D.StageNumber, MySite, GMP.Width, GMP.Height, dpfc, IsLatLongPos, MyMaxDist, GMP, e.Graphics, False, MyZoomLev, MyViewFl, False, False)
             If imgBack IsNot Nothing Then
                 IsDrawn = True
             End If
@@ -93,9 +95,13 @@ Public Class FRM_GMAPtool
                 gr.FillRectangle(br, rec)
 
                 ProjectPlanDraw.GenerateGMAPimage(Project3D, Project3D.StageNumber, MySite, GMP.Width, GMP.Height, dpfc, IsLatLongPos, MyMaxDist, GMP, gr, False, MyZoomLev, MyViewFl, False, False)
+                br.Dispose()
+                gr.Dispose()
                 IsDrawn = True
 
                 Me.Hide()
+            Else
+                bm.Dispose()
             End If
         Catch ex As Exception
 
