@@ -27,16 +27,19 @@ Public Class FRM_GenerateDippedZonesWiz
         For i = 1 To Project3D.Soils.Count - 1
             CBX_SoilType.Items.Add(Project3D.Soils.Item(i).Name)
         Next
-        CBX_SoilType.SelectedIndex = 0
+        If CBX_SoilType.Items.Count > 0 Then CBX_SoilType.SelectedIndex = 0
         ShowDialog()
     End Sub
 
     Private Sub BTN_Ok_Click(sender As Object, e As EventArgs) Handles BTN_Ok.Click
-        dipAngle = TXT_DipAngle.Text
+        Dim dip, thick, spac As Double
+        If Not Double.TryParse(TXT_DipAngle.Text, dip) OrElse Not Double.TryParse(TXT_THICK.Text, thick) _
+            OrElse Not Double.TryParse(TXT_Spacing.Text, spac) Then Return
+        dipAngle = dip
         ' Set only on OK, so it stays 0 after Cancel.
         getVals = -1
-        thickness = TXT_THICK.Text
-        spacing = TXT_Spacing.Text
+        thickness = thick
+        spacing = spac
         SoilIndx1 = CBX_SoilType.SelectedIndex + 1
         Me.Hide()
     End Sub
