@@ -116,6 +116,7 @@ Public Class FRM_GeoTechTest
         Dim i As Integer = LST.SelectedIndex
         If i < 0 Then Exit Sub
         MyT.Item(i).name = sender.Text
+        LST.Items(i) = sender.Text
     End Sub
 
     Private Sub TXT_Performed_Validated(sender As Object, e As EventArgs) Handles TXT_Performed.Validated
@@ -147,8 +148,8 @@ Public Class FRM_GeoTechTest
         Dim T As New GeotechTest
         Dim N As Integer = MyT.Count + 1
         With T
-            .BoringIndex = 1
-            .SoilIndex = 1
+            .BoringIndex = Math.Min(1, CBX_Boring.Items.Count - 1)
+            .SoilIndex = Math.Min(1, CBX_SOIL_TYPES.Items.Count - 1)
             .TestType = TestType
             .ResetSetBasedOnType()
             ' The number follows the count, so with "Test 1" and "Test 2", deleting "Test 1" and
