@@ -76,10 +76,12 @@ Public Class FRM_Geogrids
 
             If MySS1 Is Nothing OrElse MySS1.Count = 0 Then
             Else
-                ' The panels shown here follow the first entry. Setting Checked raises
+                ' The panels shown here follow the selected entry, or the first when none is
+                ' selected. Setting Checked raises
                 ' CheckedChanged, which writes Is_Unixial into the currently selected entry.
-                Rbtn_Steel_Grid.Checked = MySS1(0).Is_Unixial
-                If MySS1(0).Is_Unixial Then
+                Dim nShow As Integer = Math.Max(LST_Geosynthetics.SelectedIndex, 0)
+                Rbtn_Steel_Grid.Checked = MySS1(nShow).Is_Unixial
+                If MySS1(nShow).Is_Unixial Then
                     PictureBox1.Image = ImageList2.Images(1)
                     Panel2.Visible = False
                     Panel3.Visible = True
@@ -368,7 +370,7 @@ Public Class FRM_Geogrids
             Dim nSel As Integer = MySS1.Count - 1
 
 
-            If MsgBox(Msg, MsgBoxStyle.YesNo, "Warning: Replace section?") = MsgBoxResult.Yes Then
+            If nSel >= 0 AndAlso MsgBox(Msg, MsgBoxStyle.YesNo, "Warning: Replace section?") = MsgBoxResult.Yes Then
                 ' A replaced entry keeps its MyInit value, so references to it stay on the same
                 ' slot.
                 F.PassToGeotextile(MySS1(nSel))
@@ -385,17 +387,17 @@ Public Class FRM_Geogrids
 
             End If
 
-            Rbtn_Steel_Grid.Checked = MySS1(nSel).Is_Unixial
             ' Selecting the row refreshes the fields with the imported values.
             LST_Geosynthetics.SelectedIndex = nSel
+            Rbtn_Steel_Grid.Checked = MySS1(nSel).Is_Unixial
 
         End If
 
     End Sub
 
     ''' <summary>
-    ''' The text is converted to Long before the sign check. "2.6" becomes 3, and "-0.4" rounds to 0
-    ''' and passes. Values beyond the Long range throw, and the caller shows that message.
+    ''' The text is converted to Double before the sign check, so "-0.4" is rejected.
+    ''' A failed conversion throws, and the caller shows that message.
     ''' </summary>
     Private Sub ValidatePositiveNumber(ByVal sender As Object)
         If sender.Text.Length = 0 Then
@@ -407,7 +409,7 @@ Public Class FRM_Geogrids
             If Ix = False Then
                 Throw New Exception("Enter a numeric value")
             Else
-                Dim t As Long = sender.Text
+                Dim t As Double = sender.Text
                 If t < 0 Then Throw New Exception("Enter a positive value")
             End If
         End If
@@ -738,9 +740,9 @@ Public Class FRM_Geogrids
         MySS1(j).Jstr = sender.Text
     End Sub
     ''' <summary>
-    ''' Attached to TXT_J, not to Txt_Jstr.
+    ''' Attached to Txt_Jstr.
     ''' </summary>
-    Private Sub TXT_Jstr_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles TXT_J.Validating
+    Private Sub TXT_Jstr_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Txt_Jstr.Validating
         Try
             ValidatePositiveNumber(sender)
         Catch ex As Exception
