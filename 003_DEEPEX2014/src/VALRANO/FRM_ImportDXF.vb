@@ -53,11 +53,11 @@ Public Class FRM_ImportDXF
         Panel2.Visible = False
         Panel3.Visible = False
 
-        ' Default coordinates are fractions of the span width, not offsets from Xmin. For Xmin 0
+        ' Default coordinates are offsets from Xmin by fractions of the span width. For Xmin 0
         ' and Xmax 30 they are 15, 10 and 20.
-        TXT_W1_1.Text = (Xmax - Xmin) / 2
-        TXT_W1_2.Text = (Xmax - Xmin) / 3
-        TXT_W2_2.Text = 2 * (Xmax - Xmin) / 3
+        TXT_W1_1.Text = Xmin + (Xmax - Xmin) / 2
+        TXT_W1_2.Text = Xmin + (Xmax - Xmin) / 3
+        TXT_W2_2.Text = Xmin + 2 * (Xmax - Xmin) / 3
 
         ' Display the form as a modal dialog box.
         Dim myfun = Me.ShowDialog()
@@ -96,12 +96,12 @@ Public Class FRM_ImportDXF
         If Use2walls Then
             Xwall1 = TXT_W1_2.Text
             If (TXT_W1_2.Text <= Xmin) Or (TXT_W1_2.Text + WWall >= Xmax) Then
-                Xwall1 = (Xmin + Xmax) / 3
+                Xwall1 = Xmin + (Xmax - Xmin) / 3
                 MsgBox(ControlledValue)
             End If
             Xwall2 = TXT_W2_2.Text
             If (TXT_W2_2.Text <= Xmin) Or (TXT_W2_2.Text + WWall >= Xmax) Then
-                Xwall2 = (2 * (Xmin + Xmax) / 3)
+                Xwall2 = Xmin + (2 * (Xmax - Xmin) / 3)
                 MsgBox(ControlledValue)
             End If
         End If
@@ -224,10 +224,10 @@ Public Class FRM_ImportDXF
     End Sub
 
     Private Sub TXT__W1_2_Validating(sender As Object, e As CancelEventArgs) Handles TXT_W1_2.Validating
-        Dim mytxt As Double = sender.text
         Dim WWall As Double = Project3D.DesignSections(nDesignSection).Staging(0).MyWall.W
         Try
-            If mytxt >= MyXmin And mytxt + WWall <= MyXmax Then
+            Dim mytxt As Double = sender.text
+            If mytxt > MyXmin And mytxt + WWall < MyXmax Then
                 Return
             Else
                 Throw New Exception("Value not between the limits")
@@ -247,11 +247,11 @@ Public Class FRM_ImportDXF
     End Sub
 
     Private Sub TXT__W2_2_Validating(sender As Object, e As CancelEventArgs) Handles TXT_W2_2.Validating
-        Dim mytxt As Double = sender.text
         Dim WWall As Double = Project3D.DesignSections(nDesignSection).Staging(0).MyWall.W
 
         Try
-            If mytxt >= MyXmin And mytxt + WWall <= MyXmax Then
+            Dim mytxt As Double = sender.text
+            If mytxt > MyXmin And mytxt + WWall < MyXmax Then
                 Return
             Else
                 Throw New Exception("Value not between the limits")
