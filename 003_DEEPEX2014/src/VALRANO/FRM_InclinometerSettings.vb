@@ -44,7 +44,7 @@ Partial Class FRM_InclinometerSettings
         Dim A, I As Integer
 
         If MyI.Readings IsNot Nothing Then
-            If LST_FileChoosen.Items.Count > 0 Then
+            If MyI.Readings.Length > 0 Then
                 A = MyI.Readings.GetUpperBound(0)
                 For I = 0 To A
                     LST_FileChoosen.Items.Add(MyI.Readings(I).MyDataFile)
@@ -96,6 +96,7 @@ SkipSections:
             CBX_Spiral.Enabled = False
         Else
             CBX_Spiral.Enabled = True
+            CBX_Spiral.Items.Clear()
             A = MOD_InclinoViewer.MySite.MySpirals.GetUpperBound(0)
             For I = 0 To A
                 ' The "I: " prefix is only a label. The list position still equals the array
@@ -111,6 +112,7 @@ SkipSections:
             CBX_TransposeIndex.Enabled = False
         Else
             CBX_TransposeIndex.Enabled = True
+            CBX_TransposeIndex.Items.Clear()
             A = MOD_InclinoViewer.MySite.MyTranspose.GetUpperBound(0)
             For I = 0 To A
                 CBX_TransposeIndex.Items.Add(I & ": " & MOD_InclinoViewer.MySite.MyTranspose(I).Name)
@@ -146,10 +148,10 @@ SkipSections:
             TXT_Xmax.Text = MyI.GraphScaleCumulative.Xaxis.Max
             TXT_xMin.Text = MyI.GraphScaleCumulative.Xaxis.Min
         End If
-        ' The checkbox on the next line can fire its handler, which sets this list to index 1.
-        ' That replaces the value loaded here whenever the check state changes.
-        CBX_DepthType_Dif.SelectedIndex = MyI.DepthType_Difference
+        ' The checkbox can fire its handler, which sets this list to index 1.
+        ' The stored value is therefore loaded after the check state is set.
         CHK_UseDifferentElevations.Checked = MyI.UseDifferentElevations
+        CBX_DepthType_Dif.SelectedIndex = MyI.DepthType_Difference
         CHK_ReportDepths.Checked = MyI.ReportDepths
         CBX_ExcLevels.SelectedIndex = MyI.PlotExcavationDepth
         CBX_WaterLevels.SelectedIndex = MyI.PlotWaterLevels
@@ -290,32 +292,30 @@ SkipSections:
 
         MyI.BaseReadingIndex = CBX_BASE_READ.SelectedIndex
 
-        ' This tests the value held before this save, because the checkbox is read into it further
-        ' down. A scale created here uses the defaults, and the axis text boxes are not applied
-        ' until the next save.
-        If Not MyI.IsHorizontalInclinometer Then
+        ' This tests the checkbox directly, because it is read into the inclinometer further
+        ' down. A scale created here starts from the defaults, and the axis text boxes are then
+        ' applied to it.
+        If Not CHK_IsHorizontal.Checked Then
 
             If MyI.GraphScaleCumulative Is Nothing Then
                 MyI.GraphScaleCumulative = New MOD_Graph.GraphScale(MySite.UnitsDx, False)
-            Else
+            End If
                 MyI.GraphScaleCumulative.Xaxis.IsCustom = CHK_CustomX.Checked
                 MyI.GraphScaleCumulative.Xaxis.TickBig = TXT_MajorUnit.Text
                 MyI.GraphScaleCumulative.Xaxis.TickSmall = TXT_MinorUnit.Text
                 MyI.GraphScaleCumulative.Xaxis.Max = TXT_Xmax.Text
                 MyI.GraphScaleCumulative.Xaxis.Min = TXT_xMin.Text
                 MyI.GraphScaleCumulative.Yaxis.IsCustom = False
-            End If
         Else
             If MyI.GraphScaleCumulative Is Nothing Then
                 MyI.GraphScaleCumulative = New MOD_Graph.GraphScale(MySite.UnitsDx, True)
-            Else
+            End If
                 MyI.GraphScaleCumulative.Xaxis.IsCustom = False
                 ' On a horizontal inclinometer, the boxes labelled for the X axis set the Y axis.
                 MyI.GraphScaleCumulative.Yaxis.TickBig = TXT_MajorUnit.Text
                 MyI.GraphScaleCumulative.Yaxis.TickSmall = TXT_MinorUnit.Text
                 MyI.GraphScaleCumulative.Yaxis.Max = TXT_Xmax.Text
                 MyI.GraphScaleCumulative.Yaxis.Min = TXT_xMin.Text
-            End If
 
         End If
         MyI.DepthType_Difference = CBX_DepthType_Dif.SelectedIndex
@@ -347,7 +347,7 @@ SkipSections:
         End If
 
         If Not CBX_FontLegend.SelectedIndex <= 0 Then
-            MyI.FontSizeLegend = CInt(CBX_Font.Items(CBX_FontLegend.SelectedIndex))
+            MyI.FontSizeLegend = CInt(CBX_FontLegend.Items(CBX_FontLegend.SelectedIndex))
         Else
             MyI.FontSizeLegend = -1
         End If
@@ -434,8 +434,8 @@ SkipSections:
 
         If MyProbes Is Nothing Or Not CHK_UseProbeFile.Checked Then Exit Sub
 
-        Dim sel As Integer = CBX_Probes.SelectedIndex - 1
-        ' With the first entry or no entry selected, every field stays enabled.
+        Dim sel As Integer = CBX_Probes.SelectedIndex
+        ' With no entry selected, every field stays enabled.
         If sel < 0 Then Exit Sub
 
         If MyProbes(sel).LineItems(0).Use Then TBX_InstName.Enabled = False
