@@ -113,6 +113,7 @@ Public Class FRM_LineResults3DGraphs
     Private Sub GenerateLineCorrelationGraphWithDispNode(ByRef C As CorrelationValuePicker, ByRef MyN As Integer)
 
         C.clearCurves()
+        C.GraphControl.GraphPane.YAxis.Scale.IsReverse = False
 
         Dim s As NodeResult3DSET = o.RES(MyN)
 
