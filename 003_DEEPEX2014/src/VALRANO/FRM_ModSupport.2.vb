@@ -191,10 +191,10 @@ Partial Public Class FRM_ModSupport
             sender.Text = MyVal 'round to integer
             Dim nUpperLimit As Integer
             nUpperLimit = CInt(TXT_Pr2.Text)
-            ' Pr1's upper bound is the larger of Pr2 and the section's stage count. Example: Pr2 =
-            ' 3 and Nstages = 6 accepts Pr1 from 0 to 6. CInt of a non-numeric Pr2 throws, so the
+            ' Pr1's upper bound is the smaller of Pr2 and the section's stage count. Example: Pr2 =
+            ' 3 and Nstages = 6 accepts Pr1 from 0 to 3. CInt of a non-numeric Pr2 throws, so the
             ' error is shown on Pr1.
-            nUpperLimit = Math.Max(nUpperLimit, Project3D.DesignSections(nSectionCur).Nstages)
+            nUpperLimit = Math.Min(nUpperLimit, Project3D.DesignSections(nSectionCur).Nstages)
             Dim nLowerLimit As Integer
             nLowerLimit = 0
             Dim MyMsg As String
@@ -500,13 +500,12 @@ Partial Public Class FRM_ModSupport
                     End If
                     CHK_IsHelical.Visible = True
                 End If
-                ' Tiebacks.GetUpperBound(0) is -1 when the array is empty, so the Else branch sets
-                ' SelectedIndex 0 on an empty list. That throws, and the catch below skips every
-                ' remaining step in this Try. A MySPIndex past the end of the list falls back to
+                ' Tiebacks.GetUpperBound(0) is -1 when the array is empty, and an empty list is
+                ' left without a selection. A MySPIndex past the end of the list falls back to
                 ' the first entry.
                 If MySPIndex <= Index Then
                     CBX_Index.SelectedIndex = MySPIndex
-                Else
+                ElseIf CBX_Index.Items.Count > 0 Then
                     CBX_Index.SelectedIndex = 0
                 End If
 
