@@ -124,7 +124,7 @@ Partial Public Class FRM_ModSupport
 
         ' The base-slab plug option is shown only for type 3, the only case that sets ShowYield.
         CHK_TreatAsBaseSlab.Visible = ShowYield
-        CHK_ELPL_UseMaterial.Checked = MySP.UseMaterialStiff
+        CHK_ELPL_UseMaterial.Checked = MySPT.UseMaterialStiff
         TXT_ELPL_Stiff.Text = MySPT.ELPL_stiff
         CBX_MatType.SelectedIndex = MySPT.MatType
         CBX_ELPL_MatIndex.SelectedIndex = MySPT.MatIndex
@@ -147,9 +147,13 @@ Partial Public Class FRM_ModSupport
             TXT_LLslab.Text = MySPT.wL(CurStage)
         Catch ex As Exception
             ' If wL has no entry for CurStage, the array is resized to the stage count of the
-            ' current section. ReDim Preserve keeps the existing values and zero-fills the new
-            ' ones, and the box then shows 0.
-            ReDim Preserve MySPT.wL(Project3D.DesignSections(nSectionCur).Nstages)
+            ' current section, or up to CurStage when no section is current. ReDim Preserve keeps
+            ' the existing values and zero-fills the new ones, and the box then shows 0.
+            If nSectionCur >= 0 Then
+                ReDim Preserve MySPT.wL(Project3D.DesignSections(nSectionCur).Nstages)
+            Else
+                ReDim Preserve MySPT.wL(CurStage)
+            End If
             TXT_LLslab.Text = 0
         End Try
         CHK_AdjustPrestress.Checked = MySPT.IsPrestressed(CurStage)
@@ -164,7 +168,7 @@ Partial Public Class FRM_ModSupport
             End If
         Else
             TXT_Pr1.Text = 0
-            TXT_Pr2.Text = MySP.IsActive.GetUpperBound(0)
+            TXT_Pr2.Text = MySPT.IsActive.GetUpperBound(0)
         End If
         If MySPT.IsPrestressed(CurStage) Then
             TXT_Prestress.Enabled = True
@@ -229,7 +233,7 @@ Partial Public Class FRM_ModSupport
             TXT_Temperature.Text = MySPT.Temperature(CurStage)
         Catch ex As Exception
         End Try
-        SLAB_EffectI.Value = MySP.MomentEffective
+        SLAB_EffectI.Value = MySPT.MomentEffective
         ' An index the heel-block combo cannot hold clears the connection checkbox and disables
         ' both heel-block controls for the rest of the session.
         Try
