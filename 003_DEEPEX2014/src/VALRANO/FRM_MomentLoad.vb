@@ -157,9 +157,9 @@ Public Class FRM_MomentLoad
                 ' Writes back the integer value, so "3.5" becomes 4 and "2.5" becomes 2.
                 sender.Text = i
                 imax = CInt(TXT_Pr2.Text)
-                ' The upper bound is never below Nstages, even if TXT_Pr2 is lower. Text in
+                ' The upper bound is the lower of TXT_Pr2 and Nstages. Text in
                 ' TXT_Pr2 that is not numeric throws and is reported as the error.
-                imax = Math.Max(imax, .DesignSections(nSectionCur).Nstages)
+                imax = Math.Min(imax, .DesignSections(nSectionCur).Nstages)
                 imin = 0
                 If i < imin Or i > imax Then
                     msg = "Enter a stage between " & imin & " and " & imax
@@ -273,7 +273,9 @@ Public Class FRM_MomentLoad
         If RB_PrestALL.Checked Then
             MyStart = 0
             MyEnd = MyL.IsActive.GetUpperBound(0)
-            MyL.IsActive(MyN) = CHK_Active.Checked
+            For i = MyStart To MyEnd
+                MyL.IsActive(i) = CHK_Active.Checked
+            Next
         End If
         ' Both ends of the From/To range are inclusive.
         If RB_PrestFromTo.Checked Then
