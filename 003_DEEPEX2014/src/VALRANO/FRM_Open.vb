@@ -66,19 +66,20 @@ Public Class FRM_Open
 
     Private Sub LST_DIR_SelectedIndexChanged(sender As Object, e As EventArgs) Handles LST_DIR.SelectedIndexChanged
         ' Deselecting also fires this event. The empty SelectedIndices then makes ic(0) throw and
-        ' jump here, leaving TXT_Info blank and SelectedFolder at its last value.
+        ' jump here, leaving TXT_Info blank and SelectedFolder cleared.
         On Error GoTo finishere
 
         Dim s As String
         Dim ic As ListView.SelectedIndexCollection = LST_DIR.SelectedIndices
         Me.TXT_Info.Text = " "
+        SelectedFolder = Nothing
         Dim anti As Integer = CInt(ic(0).ToString)
         s = LST_DIR.Items.Item(anti).Text
         If s <> "" Then
-            SelectedFolder = s
             Dim tempsitFile2 As String = MySite.myPrefs.DataPath + s
             Dim xN As XmlNodeList = MOD_XML.ReturnXmlNodeList(tempsitFile2 + "\" + "conf.xml", "/site")
             tempSite.ReadFromXML(xN)
+            SelectedFolder = s
             s = "Name: " + tempSite.Name + vbNewLine
             s = s + "State: " + tempSite.State + vbNewLine
             s = s + "Description: " + tempSite.Desc + vbNewLine
