@@ -394,6 +394,12 @@ Partial Public Class FRM_RT_Wall
         DrawAbutmentPlan(PBX_PLAN)
         DrawAbutmentPlan(PBX_QUAY)
     End Sub
+    Private iPileRowDeleting As Integer = -1
+
+    Private Sub DGV_PILES_UserDeletingRow(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DGV_PILES.UserDeletingRow
+        iPileRowDeleting = e.Row.Index
+    End Sub
+
     Private Sub DVG_Piles_UserDeletedRow(sender As Object, e As DataGridViewRowEventArgs) Handles DGV_PILES.UserDeletedRow
 
 
@@ -404,10 +410,10 @@ Partial Public Class FRM_RT_Wall
 
         Dim i As Integer
         Try
-            ' The current row index picks the pile to remove, which keeps Piles in step with the
-            ' grid rows. With no current row it falls back to index 0 and hides the fixed-piles
-            ' box.
-            i = Me.DGV_PILES.CurrentRow.Index
+            ' The index of the row being deleted picks the pile to remove, which keeps Piles in
+            ' step with the grid rows. With no current row left the fixed-piles box is hidden.
+            If Me.DGV_PILES.CurrentRow Is Nothing Then Me.CHK_PilesAreFixed.Visible = False
+            i = iPileRowDeleting
         Catch ex As Exception
             i = 0
             Me.CHK_PilesAreFixed.Visible = False
@@ -450,7 +456,10 @@ Partial Public Class FRM_RT_Wall
         ' they stand now.
         Call Rtemp.ResetPileXYZ(0, 0, Rtemp.y(0), Project3D, 0)
         Call Rtemp.DrawPlan(G, GSp0, MyN, 0, 0, 0, 0, 0, Project3D.GeneralInfo, Project3D)
+        G.Dispose()
+        Dim oldImage As Image = P.Image
         P.Image = DW
+        If oldImage IsNot Nothing Then oldImage.Dispose()
     End Sub
 
 
@@ -486,10 +495,17 @@ Partial Public Class FRM_RT_Wall
         End Select
 
     End Sub
+    Private iQuayRowDeleting As Integer = -1
+
+    Private Sub DGV_QUAY_UserDeletingRow(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DGV_QUAY.UserDeletingRow
+        iQuayRowDeleting = e.Row.Index
+    End Sub
+
     Private Sub DGV_QUAY_UserDeletedRow(sender As Object, e As DataGridViewRowEventArgs) Handles DGV_QUAY.UserDeletedRow
 
         ' The deleted row's index removes the zone at the same position.
-        Dim i As Integer = e.Row.Index
+        Dim i As Integer = iQuayRowDeleting
+        iQuayRowDeleting = -1
 
         If i < 0 Then Exit Sub
 
