@@ -88,8 +88,17 @@ Partial Public Class FRM_RT_Wall
 
     End Sub
 
+    Private iBlockRowDeleting As Integer = -1
+
+    Private Sub DGV_Blocks_UserDeletingRow(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DGV_Blocks.UserDeletingRow
+        iBlockRowDeleting = e.Row.Index
+    End Sub
+
     Private Sub dgv_blocks_row_Deleted(ByVal sender As Object, e As DataGridViewRowEventArgs) Handles DGV_Blocks.UserDeletedRow
-        Dim iTemp As Integer = DGV_Blocks.CurrentRow.Index
+        ' The deleted row's index, taken before deletion; the current row is gone or another one.
+        Dim iTemp As Integer = iBlockRowDeleting
+        iBlockRowDeleting = -1
+        If iTemp < 0 Then Exit Sub
         Rtemp.Blocks.RemoveAt(iTemp)
 
         Rtemp.H = 0.0
@@ -97,7 +106,7 @@ Partial Public Class FRM_RT_Wall
             Rtemp.H += B.h
         Next
         TXT_H.Text = Rtemp.H
-        Rtemp.B = Rtemp.Blocks.Item(0).b
+        If Rtemp.Blocks.Count > 0 Then Rtemp.B = Rtemp.Blocks.Item(0).b
         TXT_B.Text = Rtemp.B
         GetTempWall()
     End Sub
@@ -119,8 +128,14 @@ Partial Public Class FRM_RT_Wall
 #End Region
     Private Sub BTN_GEN_AUTOSEGMENTAL_PEIRAEUS_Click(sender As Object, e As EventArgs) Handles BTN_GEN_AUTOSEGMENTAL_PEIRAEUS.Click
         Dim btmp As New MOD_SegmentalBlock.SegmentalBlock
-        ' Non-numeric text makes CDbl throw here, before any block is changed.
-        Rtemp.H = CDbl(TXT_HwallWiz.Text)
+        ' Non-numeric text is flagged on the box, and no block is changed.
+        Try
+            Rtemp.H = CDbl(TXT_HwallWiz.Text)
+            ErrorProvider1.SetError(TXT_HwallWiz, "")
+        Catch ex As Exception
+            ErrorProvider1.SetError(TXT_HwallWiz, ex.Message)
+            Exit Sub
+        End Try
         If Rtemp.Blocks.Count > 0 Then
             Dim jtemp As Integer = 0
 
