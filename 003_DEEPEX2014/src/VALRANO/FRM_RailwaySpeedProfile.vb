@@ -17,6 +17,8 @@ Public Class FRM_RailwaySpeedProfile
         Me.ShowDialog()
 
         If (Me.GetVals) Then
+            ' A trial on a copy first, so text that cannot be converted throws before o changes.
+            GetFRM(o.Clone)
             GetFRM(o)
         End If
 
