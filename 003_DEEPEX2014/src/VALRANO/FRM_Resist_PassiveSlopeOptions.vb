@@ -76,8 +76,8 @@ Public Class FRM_Resist_PassiveSlopeOptions
         Else
             If (MyWallIndex <= 0) Then
                 UpdateMyFRM(DS.Staging(0).S(MyN))
-            ElseIf (MyWallIndex = 1) Then
-                UpdateMyFRM(DS.Staging(1).S(MyN))
+            Else
+                UpdateMyFRM(DS.Staging(MyWallIndex).S(MyN))
             End If
         End If
     End Sub
