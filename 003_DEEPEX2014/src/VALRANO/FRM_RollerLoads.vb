@@ -20,7 +20,7 @@ Public Class FRM_RollerLoads
 
             If Rtemp.Count > 0 Then
                 For I = 0 To Rtemp.Count - 1
-                    Dim nm As String = "RL" & CStr(I + 1)
+                    Dim nm As String = Rtemp(I).Name
                     LST_BPlates.Items.Add(nm)
                 Next
                 LST_BPlates.SelectedIndex = 0
@@ -199,7 +199,7 @@ Public Class FRM_RollerLoads
                 Dim msg As String = "Would you like to add this as a new roller load?"
                 ' The selection is read before the prompt, and answering No overwrites that load.
                 Dim n As Integer = LST_BPlates.SelectedIndex
-                If MsgBox(msg, MsgBoxStyle.YesNo, MyProgName & ":  Add as new?") = MsgBoxResult.Yes Then
+                If n < 0 OrElse MsgBox(msg, MsgBoxStyle.YesNo, MyProgName & ":  Add as new?") = MsgBoxResult.Yes Then
                     Rtemp.Add(frmLD)
                     Me.LST_BPlates.Items.Add(frmLD.Name)
                     LST_BPlates.SelectedIndex = LST_BPlates.Items.Count - 1
