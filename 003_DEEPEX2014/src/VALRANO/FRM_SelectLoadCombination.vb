@@ -49,8 +49,8 @@ Public Class FRM_SelectLoadCombination
         End Try
 
         Try
-            CHK_UseLC.Checked = DS.UseLoadCombination
             Dim LCIndex As Integer = LoadCombinations.GetUpperBound(0)
+            CHK_UseLC.Checked = DS.UseLoadCombination
             If DS.UseLoadCombination And (LCIndex >= 0) Then
                 Me.CBX_LoadCombs.Enabled = True
             End If
@@ -72,9 +72,12 @@ Public Class FRM_SelectLoadCombination
     Private Sub CHK_UseLC_CheckedChanged(sender As Object, e As EventArgs) Handles CHK_UseLC.CheckedChanged
         Try
             Dim LCIndex As Integer = LoadCombinations.GetUpperBound(0)
-            If LCIndex >= 0 Then
+            If CHK_UseLC.Checked AndAlso LCIndex >= 0 Then
                 PANEL_LoadComb.Enabled = True
                 CBX_LoadCombs.Enabled = True
+            Else
+                ' The panel stays enabled: it holds this checkbox, which must stay usable.
+                CBX_LoadCombs.Enabled = False
             End If
         Catch ex As Exception
             PANEL_LoadComb.Enabled = False
