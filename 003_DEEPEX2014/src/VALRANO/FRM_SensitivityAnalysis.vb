@@ -120,8 +120,8 @@ Partial Friend Class FRM_SensitivityAnalysis
             Dim v As Double = DSref.SensitivityAna.stringToVariable(cell0.Value, cell1.Value)
             DGV.Rows(row_index).Cells(2).Value = v
             ' Ranges start at ±10% of the current value: for v = 200, min is 180 and max is 220.
-            DGV.Rows(row_index).Cells(3).Value = 0.9 * v
-            DGV.Rows(row_index).Cells(4).Value = 1.1 * v
+            DGV.Rows(row_index).Cells(3).Value = Math.Min(0.9 * v, 1.1 * v)
+            DGV.Rows(row_index).Cells(4).Value = Math.Max(0.9 * v, 1.1 * v)
 
         ElseIf row_index >= 0 And col_index = 1 Then
             DGV.Rows(row_index).Cells(1).Value = cmbbox.SelectedItem
@@ -129,8 +129,8 @@ Partial Friend Class FRM_SensitivityAnalysis
             Dim cell1 As DataGridViewComboBoxCell = DGV.Rows(row_index).Cells(1)
             Dim v As Double = DSref.SensitivityAna.stringToVariable(cell0.Value, cell1.Value)
             DGV.Rows(row_index).Cells(2).Value = v
-            DGV.Rows(row_index).Cells(3).Value = 0.9 * v
-            DGV.Rows(row_index).Cells(4).Value = 1.1 * v
+            DGV.Rows(row_index).Cells(3).Value = Math.Min(0.9 * v, 1.1 * v)
+            DGV.Rows(row_index).Cells(4).Value = Math.Max(0.9 * v, 1.1 * v)
         End If
 
     End Sub
@@ -153,16 +153,20 @@ Partial Friend Class FRM_SensitivityAnalysis
 
         Dim v As Double = DSref.SensitivityAna.stringToVariable(cell0.Value, cell1.Value)
         DGV.Rows(DGV.Rows.Count - 1).Cells(2).Value = v
-        DGV.Rows(DGV.Rows.Count - 1).Cells(3).Value = 0.9 * v
-        DGV.Rows(DGV.Rows.Count - 1).Cells(4).Value = 1.1 * v
+        DGV.Rows(DGV.Rows.Count - 1).Cells(3).Value = Math.Min(0.9 * v, 1.1 * v)
+        DGV.Rows(DGV.Rows.Count - 1).Cells(4).Value = Math.Max(0.9 * v, 1.1 * v)
     End Sub
 
     Private Sub BTN_deleteVar_Click(sender As Object, e As EventArgs) Handles BTN_deleteVar.Click
 
-        For Each sel_cells In DGV.SelectedCells()
-            If (sel_cells.Selected()) Then
-                DGV.Rows.RemoveAt(sel_cells.RowIndex)
+        Dim sel_rows As New List(Of DataGridViewRow)
+        For Each sel_cells As DataGridViewCell In DGV.SelectedCells()
+            If (sel_cells.Selected()) AndAlso Not sel_rows.Contains(sel_cells.OwningRow) Then
+                sel_rows.Add(sel_cells.OwningRow)
             End If
+        Next
+        For Each sel_row In sel_rows
+            DGV.Rows.RemoveAt(sel_row.Index)
         Next
     End Sub
 
