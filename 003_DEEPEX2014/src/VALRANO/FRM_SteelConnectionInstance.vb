@@ -11,7 +11,7 @@ Partial Public Class FRM_SteelConnectionInstance
     Private Sub UpdateHBeamWelds(ByRef C As SteelConnectionInstance)
 
         For Each w In C.StrutWelds
-            Dim L As Label
+            Dim L As Label = Nothing
             Select Case w.SideIndex
                 Case 1
                     L = FlangeOutR
@@ -460,7 +460,7 @@ Partial Public Class FRM_SteelConnectionInstance
     ''' <summary>
     ''' Thickness (column 2) and height (column 3) are shared by all stiffeners. Editing one row
     ''' writes the value into every stiffener and every row. Row i is taken to be Stiffeners(i), so
-    ''' the grid must be filled in list order. CDbl throws on text that is not a number.
+    ''' the grid must be filled in list order. Text that is not a number is replaced by the stored value.
     ''' </summary>
     Private Sub DGV_Stiffeners_CellValidated(sender As Object, e As DataGridViewCellEventArgs) Handles DGV.CellValidated
         Dim i = e.RowIndex
@@ -470,7 +470,8 @@ Partial Public Class FRM_SteelConnectionInstance
 
             Case 2
 
-                Dim t = CDbl(DGV.Item(e.ColumnIndex, i).Value)
+                Dim t As Double
+                If Not Double.TryParse(CStr(DGV.Item(e.ColumnIndex, i).Value), t) Then DGV.Item(e.ColumnIndex, i).Value = c.Stiffeners(i).T : Exit Sub
                 Dim z = -1
                 For Each sf In c.Stiffeners
                     z = z + 1
@@ -479,7 +480,8 @@ Partial Public Class FRM_SteelConnectionInstance
                 Next
             Case 3
 
-                Dim H = CDbl(DGV.Item(e.ColumnIndex, i).Value)
+                Dim H As Double
+                If Not Double.TryParse(CStr(DGV.Item(e.ColumnIndex, i).Value), H) Then DGV.Item(e.ColumnIndex, i).Value = c.Stiffeners(i).Height : Exit Sub
                 Dim z = -1
                 For Each sf In c.Stiffeners
                     z = z + 1
@@ -504,6 +506,7 @@ Partial Public Class FRM_SteelConnectionInstance
     ''' </summary>
     Private Sub BTN_DeleteStiffeners_Click(sender As Object, e As EventArgs) Handles BTN_DeleteStiffeners.Click
         c.Stiffeners.Clear()
+        DGV.Rows.Clear()
         DGV_STIFF.Rows.Clear()
 
     End Sub
