@@ -115,11 +115,11 @@ Public Class FRM_SteelGridDatabase
             ' Suffixes are appended to the existing headers, so this must run only once per form.
             DGV.Columns(1).HeaderText = DGV.Columns(1).HeaderText & " (cm)"
             DGV.Columns(2).HeaderText = DGV.Columns(2).HeaderText & " (mm)"
-            DGV.Columns(4).HeaderText = DGV.Columns(2).HeaderText & " (mm)"
+            DGV.Columns(4).HeaderText = DGV.Columns(4).HeaderText & " (mm)"
         Else
             DGV.Columns(1).HeaderText = DGV.Columns(1).HeaderText & " (in)"
             DGV.Columns(2).HeaderText = DGV.Columns(2).HeaderText & " (in)"
-            DGV.Columns(4).HeaderText = DGV.Columns(2).HeaderText & " (in)"
+            DGV.Columns(4).HeaderText = DGV.Columns(4).HeaderText & " (in)"
         End If
 
     End Sub
