@@ -38,7 +38,7 @@ Partial Public Class FRM_Struts
                 ' catch below turns that into a cancelled edit.
                 Dim current As Double = sender.text
                 If original <> current Then
-                    Dim a As Boolean
+                    Dim a As Boolean = MSG_ResetCalculation(ModMain.IsCalculated)
 
                     If a = False Then
                         e.Cancel = True
@@ -83,7 +83,7 @@ Partial Public Class FRM_Struts
                 Dim original = MOD_3D_Project.Project3D.Struts(index).BM.Zyy
                 Dim current As Double = sender.text
                 If original <> current Then
-                    Dim a As Boolean
+                    Dim a As Boolean = MSG_ResetCalculation(ModMain.IsCalculated)
 
                     If a = False Then
                         e.Cancel = True
@@ -122,7 +122,7 @@ Partial Public Class FRM_Struts
                 Dim original = MOD_3D_Project.Project3D.Struts(index).BM.J
                 Dim current As Double = sender.text
                 If original <> current Then
-                    Dim a As Boolean
+                    Dim a As Boolean = MSG_ResetCalculation(ModMain.IsCalculated)
 
                     If a = False Then
                         e.Cancel = True
@@ -161,7 +161,7 @@ Partial Public Class FRM_Struts
                 Dim original = MOD_3D_Project.Project3D.Struts(index).BM.W
                 Dim current As Double = sender.text
                 If original <> current Then
-                    Dim a As Boolean
+                    Dim a As Boolean = MSG_ResetCalculation(ModMain.IsCalculated)
                     If a = False Then
                         e.Cancel = True
                     Else
@@ -521,8 +521,7 @@ Partial Public Class FRM_Struts
             Dim a As Boolean
             Dim ix As Integer = Me.LST_Struts.SelectedIndex
             Dim section As String = CBX_SteelSection.SelectedItem
-            ' The section is loaded into MyST1 before the calculated-state check runs.
-            BeamSectionEnterNew(section)
+            ' The section is loaded into MyST1 after the calculated-state check runs.
             If ModMain.IsCalculated = True Then
                 Dim LMember As Integer = Me.LST_Struts.SelectedIndex
                 Dim original As String = MOD_3D_Project.Project3D.Struts(LMember).BM.Section.ToUpper
@@ -530,6 +529,7 @@ Partial Public Class FRM_Struts
                 ' The comparison ignores case, so a change in letter case alone is not treated as
                 ' a new section.
                 If StrComp(original, current, CompareMethod.Text) <> 0 Then
+                    a = MSG_ResetCalculation(ModMain.IsCalculated)
                     If a = False Then
                         CBX_SteelSection.Text = MOD_3D_Project.Project3D.Struts(LMember).BM.Section
                         Exit Sub
@@ -545,9 +545,10 @@ Partial Public Class FRM_Struts
                 End If
             End If
 
+            BeamSectionEnterNew(section)
             If ix >= 0 Then
-                Me.LST_Struts.Items(ix) = section
-                TXT_Name.Text = section
+                Me.LST_Struts.Items(ix) = MyST1(ix).Name
+                TXT_Name.Text = MyST1(ix).Name
             End If
 
         Catch ex As Exception
@@ -569,7 +570,6 @@ Partial Public Class FRM_Struts
             e.Handled = True
         ElseIf e.KeyChar = Chr(13) Then
             Dim i1 As Integer = Me.LST_Struts.SelectedIndex
-            MyST1(i1).BM.Section = section
             CBX_SteelSection.Text = section
             BeamSectionEnterNew(section)
         Else
