@@ -14,6 +14,7 @@ Public Class FRM_SubwayOperationGeneral
         If Me.GetVals Then
             o = OP.Clone(False)
             o.PerformOperationalAnalysis = Me.CBX_CalcMethod.SelectedIndex
+            If IsNumeric(Me.TXT_DesignLife.Text) Then o.DesignLifeYears = CDbl(Me.TXT_DesignLife.Text)
             o.CostProfileTag = ""
             ' Index 0 of each combo is "Not selected", so combo index i maps to list item i - 1.
             ' For example, SelectedIndex 3 reads OperationalCostProfiles(2).
@@ -106,7 +107,7 @@ Public Class FRM_SubwayOperationGeneral
     Private Sub BTN_EditProf_Click(sender As Object, e As EventArgs) Handles BTN_EditProf.Click
         Dim loc As Integer = Me.CBX_OpProfile.SelectedIndex
         If loc <= 0 Then Exit Sub
-        Dim o As SubwayOperationalCostProfile = Project3D.SubwayOperations.OperationalCostProfiles(loc - 1)
+        Dim o As SubwayOperationalCostProfile = OP.OperationalCostProfiles(loc - 1)
         Dim frm As New FRM_SubwayOperationalCostProf(o)
         If frm.GetVals Then
             Me.CBX_OpProfile.Items(loc) = o.NAME
@@ -119,6 +120,10 @@ Public Class FRM_SubwayOperationGeneral
             ' Column 1 is the COL_EDIT button column.
             Case 1 'Edit 
                 Dim frm As New FRM_SubwayOperationalProfile(OP.OperationalProfiles(e.RowIndex))
+                If frm.GetVals Then
+                    Dim r As Integer = e.RowIndex
+                    UpdateDGVrow(OP.OperationalProfiles(r), r)
+                End If
 
         End Select
     End Sub
