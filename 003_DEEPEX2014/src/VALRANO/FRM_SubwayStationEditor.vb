@@ -80,7 +80,7 @@ Public Class FRM_SubwayStationEditor
             d.Item(0, cc).Value = p.Point.X
             d.Item(1, cc).Value = p.Point.Y
             ' p.Shape is used as an index into the column items: 0 is Line, 1 is Arc.
-            d.Item(2, cc).Value = Me.COL_SHAPE.Items(p.Shape)
+            If p.Shape >= 0 Then d.Item(2, cc).Value = Me.COL_SHAPE.Items(p.Shape)
         Next
     End Sub
     Private Sub UpdateSUPELgrid(ByRef o As MOD_SubwayAlignment.StationTemplate, ByRef d As DataGridView)
@@ -203,6 +203,10 @@ Public Class FRM_SubwayStationEditor
     Public PassSupportHtoAll As Boolean
     Public PassWallRockEmbedToAll As Boolean
     Private Sub BTNOk_Click(sender As Object, e As EventArgs) Handles BTNOk.Click
+        If Not (IsNumeric(Me.TXT_Width.Text) AndAlso IsNumeric(Me.TXT_Length.Text) AndAlso IsNumeric(Me.TXT_R.Text) AndAlso IsNumeric(Me.TXT_ELbase.Text) AndAlso IsNumeric(Me.TXT_ST_INS.Text)) Then
+            MsgBox("Width, length, radius, base elevation and station position must be numbers.")
+            Exit Sub
+        End If
         Me.GetVals = True
         ' Hiding ends ShowDialog and returns control to the constructor, which then reads the
         ' controls.
