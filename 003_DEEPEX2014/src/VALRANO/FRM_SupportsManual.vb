@@ -305,7 +305,7 @@ Public Class FRM_SupportsManual
 
     ''' <summary>
     ''' Bad input is refused by writing the stored value back into the cell. A value that cannot
-    ''' convert to a number throws into the empty Catch, which leaves the cell text as typed and the
+    ''' convert to a number throws into the Catch, which writes the stored value back and leaves the
     ''' model unchanged.
     ''' </summary>
     Private Sub DGR_CellValidated(sender As Object, e As DataGridViewCellEventArgs) Handles DGR.CellValidated
@@ -346,17 +346,17 @@ Public Class FRM_SupportsManual
                 Case 2
                     'TYPE OF SUPPORt
                     Select Case tx1
-                        Case "Tieback"
+                        Case "Tieback", "Tirante"
                             nType = 0
-                        Case "Strut"
+                        Case "Strut", "Puntone"
                             nType = 1
-                        Case "Raker"
+                        Case "Raker", "Sbadacchio"
                             nType = 2
-                        Case "Slab"
+                        Case "Slab", "Soletta"
                             nType = 3
-                        Case "Fixed"
+                        Case "Fixed", "Fisso"
                             nType = 4
-                        Case "Spring"
+                        Case "Spring", "Molla"
                             nType = 5
                     End Select
                     ' The old Index points into another type's library, so it is reset to 0 and
@@ -432,7 +432,23 @@ Public Class FRM_SupportsManual
             End Select
 
         Catch ex As Exception
-
+            Try
+                Select Case col
+                    Case 0
+                        DGR(col, row).Value = Project3D.DesignSections(nSectionCur).Supports(row).Z
+                    Case 1
+                        DGR(col, row).Value = CInt(Project3D.DesignSections(nSectionCur).Supports(row).IsActive(nstage))
+                    Case 4
+                        DGR(col, row).Value = Project3D.DesignSections(nSectionCur).Supports(row).Angle
+                    Case 5
+                        DGR(col, row).Value = Project3D.DesignSections(nSectionCur).Supports(row).Lfree
+                    Case 6
+                        DGR(col, row).Value = Project3D.DesignSections(nSectionCur).Supports(row).Lfix
+                    Case 7
+                        DGR(col, row).Value = Project3D.DesignSections(nSectionCur).Supports(row).S
+                End Select
+            Catch ex2 As Exception
+            End Try
         End Try
 
     End Sub
@@ -547,7 +563,7 @@ Public Class FRM_SupportsManual
         Dim row As Integer, nSLBS As Integer
 
         Try
-            row = DGR.CurrentCell.RowIndex
+            row = e.Row.Index
             nSLBS = DGR.Rows.Count - 1
 
             Erase_Support(row, Project3D.DesignSections(nSectionCur).Supports, Project3D.DesignSections(nSectionCur), True, Project3D)
