@@ -83,15 +83,15 @@ Partial Public Class FRM_TableResults
         LAB_F10.Text = Project3D.GeneralInfo.UnitF + "/" + Project3D.GeneralInfo.UnitL
 
 
-        ' Any exception from loading or selecting is discarded, so the form still opens with
-        ' whatever was filled before the failure.
+        ' Any exception from loading or selecting is shown to the user, and the form still opens
+        ' with whatever was filled before the failure.
         Try
             UpdateTableW1(Project3D.DesignSections(nDS), nW, iST, nDS, MyReports(0), Project3D)
             ' The section is selected only after the tables load, so if UpdateTableW1 throws, no
             ' section is selected.
             CBX_DS.SelectedIndex = nDS
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
 
     End Sub
