@@ -100,6 +100,11 @@ Public Class FRM_TransportationServiceLevels
             End If
         Next
     End Sub
+    Private Sub DGV_SourcePoints_UserDeletingRow(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DGV_SourcePoints.UserDeletingRow
+        ' Rows map to list items by index, so the deleted row's item goes with it.
+        If e.Row.Index >= 0 AndAlso e.Row.Index < TransportAvailale.Count Then TransportAvailale.RemoveAt(e.Row.Index)
+    End Sub
+
     Private Sub FRM_TransportationServiceLevels_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
     End Sub
@@ -109,13 +114,14 @@ Public Class FRM_TransportationServiceLevels
             Case 7
                 ' Skips the header row (-1) and the new row, which have no list item.
                 If e.RowIndex < 0 OrElse e.RowIndex >= TransportAvailale.Count Then Exit Select
-                Dim tmpColor As New ColorDialog
+                Using tmpColor As New ColorDialog
                 tmpColor.Color = TransportAvailale(e.RowIndex).MyColor
 
                 If tmpColor.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                     ' The colour is stored straight on the clone, not through SavePoints.
                     TransportAvailale(e.RowIndex).MyColor = tmpColor.Color
                 End If
+                End Using
 
         End Select
     End Sub
