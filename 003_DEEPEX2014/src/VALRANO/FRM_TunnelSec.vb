@@ -536,6 +536,7 @@ Partial Public Class FRM_TunnelSec
         Dim T As TunnelSection
 
         PAN_MAIN.Enabled = True
+        LST.Enabled = True
         T = New TunnelSection(True)
         T.SetDefault(Project3D.GeneralInfo)
         ' Based on the count, so after deletions the name can repeat an existing one.
@@ -614,10 +615,12 @@ Partial Public Class FRM_TunnelSec
         NewComboboxUpdate()
     End Sub
     ''' <summary>
-    ''' Requires a selected section. Each stored id is clamped to 0..Count-1, e.g. id 5 with 3
-    ''' linings becomes 2. With no linings the result is 0, which the empty combos cannot select.
+    ''' Does nothing without a selected section. Each stored id is clamped to 0..Count-1, e.g. id 5 with 3
+    ''' linings becomes 2. With no linings the ids are left as they are.
     ''' </summary>
     Sub NewComboboxUpdate()
+
+        If LST.SelectedIndex < 0 OrElse Project3D.Linings.Count = 0 Then Exit Sub
 
         L(LST.SelectedIndex).LiningId_Initial = Math.Max(0, Math.Min(L(LST.SelectedIndex).LiningId_Initial, Project3D.Linings.Count - 1))
         CBX_cirInitialLining.SelectedIndex = L(LST.SelectedIndex).LiningId_Initial
