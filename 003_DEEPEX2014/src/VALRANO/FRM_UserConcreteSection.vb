@@ -50,7 +50,7 @@ Partial Public Class FRM_UserConcreteSection
         End Select
         TabControl1.SelectTab(1)
         MyC1 = New ConcreteSection(0)
-        SEC.Copy(MyC1)
+        If SEC IsNot Nothing Then SEC.Copy(MyC1)
         DetailSec = New MOD_ConcreteDetailSection.ConcreteDetailedSection()
         DetailSec.SetFromConcreteSection(MyC1, 0, True, False, True, 0, isBeam, 1,
                                          P3.Concrete,
@@ -589,7 +589,7 @@ Partial Public Class FRM_UserConcreteSection
                 End If
             Next
             s = "Rebar Designation is not available." & vbCrLf
-            s = "Enter Appropriate Rebar Designation."
+            s = s & "Enter Appropriate Rebar Designation."
             Throw New Exception(s)
         Catch ex As Exception
             e.Cancel = True
