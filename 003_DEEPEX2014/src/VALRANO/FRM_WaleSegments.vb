@@ -16,6 +16,7 @@ Public Class FRM_WaleSegments
     Dim WLS As New List(Of WaleSegment)
     Dim initVals As Boolean = True
     Public GetValues As Boolean
+    Dim iDeletingRow As Integer = -1
 
     ''' <summary>
     ''' These index arrays are filled when the dialog opens and passed to Examine3D_Items on OK.
@@ -196,7 +197,8 @@ Public Class FRM_WaleSegments
                 CBX_Seg.Top = iy1
                 CBX_Seg.Width = Col_WS.Width
                 Try
-                    iY = WLS(iWS).WS_Index
+                    tStr = DGR.Item(6, iWS).Value
+                    iY = CType(tStr.Substring(0, tStr.IndexOf(":")), Integer)
                     ' Setting SelectedIndex raises SelectedIndexChanged, whose handler writes the
                     ' text into column 6 and hides the combo. Showing the combo must come after
                     ' this line.
@@ -303,9 +305,10 @@ Public Class FRM_WaleSegments
 
             If iWS >= 0 Then
                 If WLS(iWS).AutoZ = True Then
-                    ' The design section follows the stored WP_Index, but the support list offered
-                    ' was built from the perimeter shown in column 5.
-                    iDS = WLS(iWS).WP_Index
+                    ' The design section follows the perimeter shown in column 5, from which the
+                    ' support list offered was built.
+                    Dim tStr As String = DGR.Item(5, iWS).Value
+                    iDS = CType(tStr.Substring(0, tStr.IndexOf(":")), Integer)
                     iDS = Project3D.WallPerimeters(iDS).DS_Index
                     If CBX_SUP.SelectedIndex >= 0 Then
                         ' With AutoZ, Z is taken from the chosen support: the perimeter leads to
@@ -337,7 +340,8 @@ Public Class FRM_WaleSegments
                 ' grid cell was already set when the item was selected.
                 WLS(iWS).SP_Index = iSUP
                 If WLS(iWS).AutoZ = True And iSUP >= 0 Then
-                    iDS = WLS(iWS).WP_Index
+                    Dim tStr As String = DGR.Item(5, iWS).Value
+                    iDS = CType(tStr.Substring(0, tStr.IndexOf(":")), Integer)
                     iDS = Project3D.WallPerimeters(iDS).DS_Index
                     If CBX_SUP.SelectedIndex >= 0 Then
                         DGR.Item(4, iWS).Value = Project3D.DesignSections(iDS).Supports(CBX_SUP.SelectedIndex).Z
@@ -384,12 +388,12 @@ Public Class FRM_WaleSegments
                 ' When WLS held IR entries before the Add, A_Index equals IR and this keeps the
                 ' same object at that position.
                 WLS(IR) = WLS(A_Index)
-                WLS(IR).Name = "New wale" & iX
+                WLS(IR).Name = "New wale" & IR
                 WLS(IR).StartPT.N1 = 0
                 WLS(IR).EndPT.N1 = 0
             Else
                 ReDim Preserve WLS(A_Index).IsActive(0)
-                WLS(IR).Name = "New wale" & iX
+                WLS(IR).Name = "New wale" & IR
                 WLS(IR).StartPT.N1 = 0
                 WLS(IR).EndPT.N1 = 0
             End If
@@ -433,6 +437,9 @@ Public Class FRM_WaleSegments
         Catch ex As Exception
         End Try
     End Sub
+    Private Sub DGR_RowsDELING(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DGR.UserDeletingRow
+        iDeletingRow = e.Row.Index
+    End Sub
     Private Sub DGR_RowsDEL(sender As Object, e As DataGridViewRowEventArgs) Handles DGR.UserDeletedRow
         Dim iRR As Integer
         Dim iRU As Integer
@@ -442,7 +449,7 @@ Public Class FRM_WaleSegments
         Try
 
             iRR = e.Row.Index
-            iRR = DGR.CurrentRow.Index
+            If iRR < 0 Then iRR = iDeletingRow
             If iRR >= 0 Then
 
                 jN = WLS.Count - 1
@@ -580,7 +587,7 @@ Public Class FRM_WaleSegments
                 Try
                     tStr = DGR.Item(1, iX).Value
                     iY = tStr.IndexOf(":")
-                    tStr = tStr.Substring(0, iY)
+                    If iY >= 0 Then tStr = tStr.Substring(0, iY)
                     W(iX).WL_Index = CType(tStr, Integer)
                 Catch ex As Exception
                 End Try
