@@ -161,7 +161,7 @@ Partial Public Class FRM_Wall
                 W1.Diaphragm(i).Ixx = TXT_Ixx.Text
                 W1.Diaphragm(i).Tf = TXT_tf.Text
                 W1.Diaphragm(i).Tw = TXT_Bw.Text
-                If W1.Diaphragm(i).Type = 0 Then
+                If W1.WallTypeClassIndex = 40 OrElse W1.WallTypeClassIndex = 20 Then
                     W1.Diaphragm(i).Tw = W1.Diaphragm(i).Bf
                 End If
                 W1.Diaphragm(i).TreatAsSlab = CHK_TreatAsSlab.Checked
@@ -319,7 +319,7 @@ Partial Public Class FRM_Wall
                         End Try
                         ' Clamps the stored material index to the last user material.
                         W1.UserBeams(j).UserMatIndex = Math.Min(d, P3.UserMat.GetUpperBound(0))
-                        W1.UserBeams(j).E = P3.UserMat(d).E
+                        W1.UserBeams(j).E = P3.UserMat(W1.UserBeams(j).UserMatIndex).E
                         W1.UserBeams(j).I = DGR1.Item(2, j).Value
                         k = 0
                         ' Codes are None 0, Shear 1, Moment 2, All 3. Any other cell value gives
