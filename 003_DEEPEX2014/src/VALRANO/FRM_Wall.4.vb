@@ -194,7 +194,7 @@ Partial Public Class FRM_Wall
                     End If
                     ' Swater and Sact are reset only when the compared values differ at three
                     ' decimals. Swater then equals W, and Sact is clamped into [Swater, S].
-                    If Math.Round(MyW1(nLST).Beam.D * P3.GeneralInfo.RoundDX, 3) <> Math.Round(MyW1(nLST).W, 3) Then
+                    If Math.Round(MyW1(nLST).Beam.D / nsP1, 3) <> Math.Round(MyW1(nLST).W, 3) Then
                         MyW1(nLST).Swater = MyW1(nLST).W
                         MyW1(nLST).Sact = Math.Max(MyW1(nLST).Sact, MyW1(nLST).Swater)
                         MyW1(nLST).Sact = Math.Min(MyW1(nLST).Sact, MyW1(nLST).S)
