@@ -23,8 +23,8 @@ Partial Public Class FRM_Wall
         ' never go out of range. It also gives the thickness field an end marker when no core
         ' member follows.
         Section = Section.TrimEnd(" ") & vbNewLine
-        ' nStop is taken before any bracketed text is removed, so it keeps the original trimmed
-        ' length plus the two line-break characters.
+        ' nStop is the trimmed length plus the two line-break characters. It is taken again after
+        ' any bracketed text is removed.
         nStop = Section.Length
         ' Test for pile splice
         Section2 = Section(0) & Section(1)
@@ -42,6 +42,7 @@ Partial Public Class FRM_Wall
             ' Removes everything from the character before "(" through ")". Example: "PM324X9.5
             ' (FILLED)" becomes "PM324X9.5" followed by the line break.
             Section = Section.Remove(nStartTemp - 1, NumberOfCharactersInThisString)
+            nStop = Section.Length
         End If
         SB1 = New SteelBeam
         ConcStr = ""
@@ -417,6 +418,7 @@ PipeFormattted:
     Private Sub BTNDuplicate_Click(sender As Object, e As EventArgs) Handles BTN_Duplicate.Click
         Try
             Dim m As Integer, nwall As Integer
+            If LST.SelectedIndex < 0 Then Exit Sub
             m = MyW1.GetUpperBound(0)
             m = m + 1
             ReDim Preserve MyW1(m)
@@ -730,9 +732,11 @@ PipeFormattted:
                 End If
         End Select
 
-        For x As Integer = 0 To CBX_SoldierPile1.Items.Count - 1
-            CBX_SteelSection.Items.Add(CBX_SoldierPile1.Items(x).ToString)
-        Next
+        If CBX_SteelSection.Items.Count = 0 Then
+            For x As Integer = 0 To CBX_SoldierPile1.Items.Count - 1
+                CBX_SteelSection.Items.Add(CBX_SoldierPile1.Items(x).ToString)
+            Next
+        End If
     End Sub
 
 
