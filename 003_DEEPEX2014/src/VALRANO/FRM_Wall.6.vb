@@ -406,7 +406,7 @@ Partial Public Class FRM_Wall
             If W.UsesRebarMAT Then
                 ' The GFRP and rebar panels are never shown together.
                 Me.PAN_GFRP.Visible = wSEC.UseGFRP
-                Me.PAN_RebarMAT.Visible = Not Me.PAN_GFRP.Visible
+                Me.PAN_RebarMAT.Visible = Not wSEC.UseGFRP
             Else
                 Me.PAN_RebarMAT.Visible = False
                 Me.PAN_GFRP.Visible = False
