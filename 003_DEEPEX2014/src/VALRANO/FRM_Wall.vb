@@ -300,7 +300,7 @@ Partial Public Class FRM_Wall
                 MOD_SteelBeams.UpdatePipeListFromDB(vbTab, CBX_SteelSection, P3.DesignSections(nDesignSection).SizeStandard)
             End If
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
 
         ' This line is outside both Try blocks, so the corrugated sheet list is filled even when
