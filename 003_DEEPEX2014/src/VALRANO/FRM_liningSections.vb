@@ -14,7 +14,7 @@ Partial Friend Class FRM_liningSections
         Dim s As Object = liningstemp(LST.SelectedIndex)
         ' The text box string is converted to the property's type at run time.
         s.MySheet.BoltOpenV = sender.Text
-        Invalidate()
+        updateGraphics()
     End Sub
 
 
@@ -23,7 +23,7 @@ Partial Friend Class FRM_liningSections
         Dim value As String = sender.text
         Dim s As Object = liningstemp(LST.SelectedIndex)
         s.MySheet.BoltOpenH = sender.Text
-        Invalidate()
+        updateGraphics()
     End Sub
 
     Private Sub TXT_COR_b_Validated(sender As Object, e As EventArgs) Handles TXT_COR_B.Validated
@@ -31,7 +31,7 @@ Partial Friend Class FRM_liningSections
         Dim value As String = sender.text
         Dim s As Object = liningstemp(LST.SelectedIndex)
         s.MySheet.b = sender.Text
-        Invalidate()
+        updateGraphics()
     End Sub
 
     Private Sub TXT_COR_A_Validated(sender As Object, e As EventArgs) Handles TXT_COR_A.Validated
@@ -39,7 +39,7 @@ Partial Friend Class FRM_liningSections
         Dim value As String = sender.text
         Dim s As Object = liningstemp(LST.SelectedIndex)
         s.MySheet.A = sender.Text
-        Invalidate()
+        updateGraphics()
     End Sub
 
     Private Sub CBX_COR_MomentCalcType_Validated(sender As Object, e As EventArgs) Handles CBX_COR_MomentCalcType.Validated
@@ -182,7 +182,7 @@ Partial Friend Class FRM_liningSections
         ' At least one section must remain. After a delete, the first section is selected.
         If liningstemp.Count = 1 Then
             MsgBox("Section list cannot be empty!", MsgBoxStyle.Critical)
-        Else
+        ElseIf LST.SelectedIndex > -1 Then
             liningstemp.RemoveAt(LST.SelectedIndex)
             updateListBox(0)
         End If
@@ -233,7 +233,9 @@ Partial Friend Class FRM_liningSections
         If LST.SelectedIndex > -1 Then
             ' Draws right away. DrawWindow_Paint repeats the drawing whenever the box is
             ' repainted, since drawing done here is not kept.
-            liningstemp(LST.SelectedIndex).draw2DSection(DrawWindow, DrawWindow.CreateGraphics)
+            Using g As System.Drawing.Graphics = DrawWindow.CreateGraphics
+                liningstemp(LST.SelectedIndex).draw2DSection(DrawWindow, g)
+            End Using
             ' The same EI and EA values are shown in both the general boxes and the rib boxes.
             TXT_EIlining.Text = liningstemp(LST.SelectedIndex).Eeq * liningstemp(LST.SelectedIndex).Ieq
             TXT_EAlining.Text = liningstemp(LST.SelectedIndex).Eeq * liningstemp(LST.SelectedIndex).Aeq
