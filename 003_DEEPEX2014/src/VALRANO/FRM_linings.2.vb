@@ -79,7 +79,7 @@ Partial Public Class FRM_linings
             Case 1
                 n = 1
                 nMat = CBX_ConcMat.SelectedIndex
-                nMat_ConcUnr = CBX_UnreinforcedPiles.SelectedIndex
+                nMat_ConcUnr = CBX_UnreinforcedPiles.SelectedIndex - 1
                 Dim frm As New FRM_StructuralMaterials(nMat, n, False, True)
                 GetVals = frm.GetVals
             Case 2
@@ -326,7 +326,7 @@ Partial Public Class FRM_linings
 
     ''' <summary>
     ''' The array holds one section per diaphragm entry, but only the first is drawn. Any exception
-    ''' is caught, so the form does not open and no message is shown.
+    ''' is caught and shown in a message, and the form does not open.
     ''' </summary>
     Private Sub BTN_DrawConcSec_Click(sender As Object, e As System.EventArgs) Handles BTN_DrawConcSec.Click
         Try
@@ -348,6 +348,7 @@ Partial Public Class FRM_linings
             End Select
             Dim frm As New FRM_DrawConcreteSection(RCSEC(0))
         Catch ex As Exception
+            MsgBox(ex.Message, vbOKOnly, MyProgName & ":  Error")
         End Try
     End Sub
 
