@@ -25,11 +25,14 @@ Partial Public Class FRM_linings
 
             Me.MyW1(nLST).Diaphragm(i).RStop(0).R = RebarFrom(Rebars, tempStr)
 
-            Me.MyW1(nLST).Diaphragm(i).RStop(0).N = CDbl(Me.TXT_NRtop.Text)
+            Try
+                Me.MyW1(nLST).Diaphragm(i).RStop(0).N = CDbl(Me.TXT_NRtop.Text)
+            Catch ex As InvalidCastException
+            End Try
 
             ' Steel area is single-bar area times bar count, rounded to RoundA digits. For
-            ' example, a bar of 2.01 with count 5 gives 10.05. CDbl throws on a blank or
-            ' non-numeric count, and this handler has no catch.
+            ' example, a bar of 2.01 with count 5 gives 10.05. A blank or non-numeric count
+            ' keeps the stored count.
             Me.MyW1(nLST).Diaphragm(i).RStop(0).Ast = Math.Round(Me.MyW1(nLST).Diaphragm(i).RStop(0).R.Ast * Me.MyW1(nLST).Diaphragm(i).RStop(0).N, Project3D.GeneralInfo.RoundA)
             Me.TXT_AsTop.Text = Me.MyW1(nLST).Diaphragm(i).RStop(0).Ast
 
@@ -47,7 +50,10 @@ Partial Public Class FRM_linings
 
             Me.MyW1(nLST).Diaphragm(i).RSbot(0).R = RebarFrom(Rebars, tempStr)
 
-            Me.MyW1(nLST).Diaphragm(i).RSbot(0).N = CDbl(Me.TXT_NRbot.Text)
+            Try
+                Me.MyW1(nLST).Diaphragm(i).RSbot(0).N = CDbl(Me.TXT_NRbot.Text)
+            Catch ex As InvalidCastException
+            End Try
 
             ' Same rule as the top layer: bar area times count, rounded to RoundA digits.
             Me.MyW1(nLST).Diaphragm(i).RSbot(0).Ast = Math.Round(Me.MyW1(nLST).Diaphragm(i).RSbot(0).R.Ast * Me.MyW1(nLST).Diaphragm(i).RSbot(0).N, Project3D.GeneralInfo.RoundA)
