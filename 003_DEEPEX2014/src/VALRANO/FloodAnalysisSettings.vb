@@ -139,14 +139,21 @@ Namespace DEEPEX2014
                             End If
                         Next
                 End Select
-                ' A zero clear distance skips debris damming entirely, so UDRAGW stays zero.
+                ' A zero clear distance or damming mode None skips debris damming entirely, so UDRAGW
+                ' stays zero.
                 Dim CLEARDISTANCE As Double = ReturnClearDistance(WSEC(DS.Staging(Windex).MyWall.MyWallIndex))
                 Dim UDRAGW(count) As Double
                 Dim CCx As Double = ModLoad
-                If CLEARDISTANCE > 0 Then
+                If CLEARDISTANCE > 0 And St.FloodSettings.DebrisDamningClosureMode <> FloodAnalysisSettings.DebrisDamning_None Then
                     MyXML.Add_SimpleEqual("clear", "distance", Math.Round(CLEARDISTANCE, 3), DS.ProjectInfo.UnitL & " between wall elements")
                     'debris
-                    Dim DCX As Double = Ccx_DebrisDamningClosureRatio(CLEARDISTANCE, DS.ProjectInfo, MyXML)
+                    Dim DCX As Double
+                    If St.FloodSettings.DebrisDamningClosureMode = FloodAnalysisSettings.DebrisDamning_User Then
+                        DCX = St.FloodSettings.Ccx_User
+                        MyXML.Add_SimpleEqual("C", "cx", Math.Round(DCX, 3), " user defined")
+                    Else
+                        DCX = Ccx_DebrisDamningClosureRatio(CLEARDISTANCE, DS.ProjectInfo, MyXML)
+                    End If
                     ' By default the debris blocks the whole water column down to ground.
                     Dim DAMNINGHEIGHT As Double = ElevGround 'Assume fully-blocked up to ground elevation
                     Select Case St.FloodSettings.DebrisDamningHeightMode
@@ -465,7 +472,7 @@ Namespace DEEPEX2014
             ''' <summary>
             ''' There is one debris impact line load (Type 15) per wall, and it is shared by all
             ''' stages. It is created on the first call only. Later calls reuse it and update only
-            ''' Px and IsActive for stage MyN.
+            ''' Px, Z and IsActive for stage MyN.
             ''' </summary>
             Public Shared Sub AdjustVesselImpactLoad(ByRef FL As FloodAnalysisSettings, ByRef df As Double, ByRef Windex As Integer, ByRef DS As DesignSection, ByRef MyN As Integer, ByRef DR_SIDE As Integer, ByRef MyXML As MyXML_Result)
                 If FL.DebrisImpactMode = FloodAnalysisSettings.DebrisMode_None Then Exit Sub
@@ -486,6 +493,7 @@ Namespace DEEPEX2014
                     LL.IsActive(MyN) = True
                     LL.name = "Debris impact load"
                     LL.Type = 15 'this is the new debris impact load
+                End If
                     Dim ElevLine As Double = 0
                     Dim WallX As Double = DS.Staging(Windex).MyWall.X
                     Dim SurfaceX As Double = DS.Staging(Windex).S(MyN).SurfaceR(0).X
@@ -499,16 +507,17 @@ Namespace DEEPEX2014
                             ' The load is placed HoverGWTtoApply above the water level on that
                             ' side. It is rounded, then never above the active wall top.
                             ElevLine = WWleftS + FL.HoverGWTtoApply
-                            LL.X = WallX
+                            If NEW_LL = True Then LL.X = WallX
                         Case 1
                             ElevLine = WWrightS + FL.HoverGWTtoApply
-                            LL.X = SurfaceX
+                            If NEW_LL = True Then LL.X = SurfaceX
                     End Select
                     ElevLine = Math.Round(ElevLine, 3)
                     ElevLine = Math.Min(ElevLine, DS.Staging(Windex).S(MyN).WallTopActive)
-                    ' The elevation Z is set only for the stage that creates the load. Stages that
-                    ' reuse an existing load keep whatever Z they already hold.
+                    ' The elevation Z is set for every stage, whether it creates or reuses the
+                    ' load.
                     LL.Z(MyN) = ElevLine
+                If NEW_LL = True Then
                     LL.WallIndex = Windex
                     LL.IsOnWall = True
                     DS.LineLoads.Add(LL)
