@@ -271,15 +271,15 @@ Canceled:
         C = tempSlidingSurface
     End Sub
     ''' <summary>
-    ''' Stores the copy in slot indx and grows the list as needed. The loop adds one more item than
-    ''' the gap: with 2 items (currentCount 1) and indx 3 it adds 3, giving 5; with an empty list
-    ''' and indx 0 it adds 2.
+    ''' Stores the copy in slot indx and grows the list as needed. The loop adds only the missing
+    ''' items: with 2 items (currentCount 1) and indx 3 it adds 2, giving 4; with an empty list
+    ''' and indx 0 it adds 1.
     ''' </summary>
     Public Sub SetTemporarySurfaceForAutoIteration(ByVal C As Object, ByVal indx As Integer)
         Dim mySlidingSurface As New SlidingSurface
         Dim currentCount As Integer = tempSlopeSurfaceList.Count - 1
         If currentCount < indx Then
-            For ki = currentCount To indx
+            For ki = currentCount + 1 To indx
                 tempSlopeSurfaceList.Add(New SlidingSurface)
             Next
         End If
