@@ -155,9 +155,17 @@ Partial Public Class FRM_Wizard
 
 
             GranularSolril.CopyTo(Project3D.Soils(NewItem), False, False)
-            ' Repopulating resets every soil picker to its first entry before the MSE backfill is
-            ' selected.
+            ' Repopulating resets every soil picker to its first entry, so the fill, natural, base
+            ' and relief choices are saved first and restored before the MSE backfill is selected.
+            Dim iSI As Integer = CBX_FILL.SelectedIndex
+            Dim iSN As Integer = CBX_NATURAL_SOIL.SelectedIndex
+            Dim iSB As Integer = CBX_BASE_SOIL.SelectedIndex
+            Dim iSR As Integer = CBX_RELIEF_SOIL.SelectedIndex
             UpdateAllSoilsLists()
+            CBX_FILL.SelectedIndex = iSI
+            CBX_NATURAL_SOIL.SelectedIndex = iSN
+            CBX_BASE_SOIL.SelectedIndex = iSB
+            CBX_RELIEF_SOIL.SelectedIndex = iSR
             CBX_MSE_BACK.SelectedIndex = NewItem - 1
             ISoilGranularBehindMSE = NewItem
         End If
