@@ -1037,7 +1037,7 @@ Friend Class GenericTunnel
             Next
 
             For j = 0 To Me.liningElementsIN.Count - 1
-                If Not i = j And (activeEx(i) And activeIn(j)) Then
+                If activeEx(i) And activeIn(j) Then
                     ' Be carefull , not to add the same node twice
                     If liningcontactNodesEX(i)(0).id = liningcontactNodesIN(j)(0).id Then
                         outputfile.WriteLine("equalDof " & Me.liningNodesEX(i)(0).id & " " & liningNodesIN(j)(0).id & " 3")
@@ -1277,12 +1277,12 @@ Friend Class GenericTunnel
         nx_last = nx_last / Math.Sqrt(1 ^ 2 + nx_last ^ 2)
 
 
-        Dim s_last As Double = Math.Sign((Me.liningNodesEX(i)(0).x - Me.liningNodesEX(i).Last.x) * (ycA - Me.liningNodesEX(i).Last.y) - (Me.liningNodesEX(i)(0).y - Me.liningNodesEX(i).Last.y) * (xcA - Me.liningNodesEX(i).Last.x))
-        Fxy(Me.liningNodesEX(i).Count - 1, 0) = Fxy(Me.liningNodesEX(i).Count - 1, 0) + ex_last / 2 * nx_last * 1.0
-        Fxy(Me.liningNodesEX(i).Count - 1, 1) = Fxy(Me.liningNodesEX(i).Count - 1, 1) + ex_last / 2 * ny_last * 1.0
+        Dim s_last As Double = Math.Sign(nx_last * (xcA - Me.liningNodesEX(i).Last.x) + ny_last * (ycA - Me.liningNodesEX(i).Last.y))
+        Fxy(Me.liningNodesEX(i).Count - 1, 0) = Fxy(Me.liningNodesEX(i).Count - 1, 0) + 1.0 / 2 * nx_last * s_last
+        Fxy(Me.liningNodesEX(i).Count - 1, 1) = Fxy(Me.liningNodesEX(i).Count - 1, 1) + 1.0 / 2 * ny_last * s_last
 
-        Fxy(0, 0) = Fxy(0, 0) + ex_last / 2 * nx_last * 1.0
-        Fxy(0, 1) = Fxy(0, 1) + ex_last / 2 * ny_last * 1.0
+        Fxy(0, 0) = Fxy(0, 0) + 1.0 / 2 * nx_last * s_last
+        Fxy(0, 1) = Fxy(0, 1) + 1.0 / 2 * ny_last * s_last
 
         Return Fxy
     End Function
@@ -1517,12 +1517,13 @@ Friend Class GenericTunnel
         Dim myx As New List(Of Double)
         Dim myy As New List(Of Double)
         Dim URl0 As String = url
-        Dim sr As New IO.StreamReader(URl0)
+        Using sr As New IO.StreamReader(URl0)
         For j = 1 To soilnodenum
             myarray = sr.ReadLine.Split({" "c, vbTab}, StringSplitOptions.RemoveEmptyEntries)
             myx.Add(myarray(0))
             myy.Add(myarray(1))
         Next
+        End Using
         Dim areas(Me.TunnelSection.Areas.Count - 1) As Double
         Dim areX0 As Double
         Dim areX As Double
