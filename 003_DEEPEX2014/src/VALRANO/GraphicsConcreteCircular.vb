@@ -64,8 +64,8 @@ Public Class GraphicsConcreteCircular
                 'draw cover
                 If hc <> 0 Then
                     ' This circle touches the outer face of the bars, whose centres lie on a
-                    ' circle of diameter - hc.
-                    drawCircle(pen2, diameter - hc + Dbar, scalea)
+                    ' circle of diameter - 2 * hc.
+                    drawCircle(pen2, diameter - 2 * hc + Dbar, scalea)
                 End If
 
                 'draw rebars
@@ -74,8 +74,8 @@ Public Class GraphicsConcreteCircular
                     ' Bars are evenly spaced starting at theta 0, where x is 0, so 6 bars lie 60
                     ' degrees apart.
                     theta = CSng(2 * Math.PI * CDbl(mynlong - 1) / CDbl(Nbars))
-                    x = CSng((diameter - hc) / 2 * Math.Sin(theta))
-                    y = CSng((diameter - hc) / 2 * Math.Cos(theta))
+                    x = CSng((diameter - 2 * hc) / 2 * Math.Sin(theta))
+                    y = CSng((diameter - 2 * hc) / 2 * Math.Cos(theta))
                     drawFillCircle(pen, Brushes.Black, Dbar, scalea, x, y)
                 Next mynlong
             End If
