@@ -131,9 +131,10 @@ Partial Module MOD_SlopeStabl
                             MyY3 = CInt(PXS * S.Slices(i).UbF)
                             If MyY3 <> 0 Then
                                 MyString = CStr(Round(S.Slices(i).UbF, 1))
-                                ' ancf and MyPXnext are used as last set by the normal arrow. The
-                                ' water arrow is laid along that direction and offset past the
-                                ' normal arrow's length, shifted 2 px right.
+                                ' The water arrow is laid along the base normal and offset past the
+                                ' normal arrow's length when it is shown, shifted 2 px right.
+                                ancf = S.Slices(i).an - PI / 2
+                                If Not ShowNormalB Then MyPXnext = 0
                                 DrawLeader(g, MyXM + 2, MyYB, MyY3, ancf, 5, MyPXnext, MyString, Pens.Blue, MyFontSmall)
                             End If
                         Catch ex As Exception
@@ -246,6 +247,7 @@ Partial Module MOD_SlopeStabl
 
 9999:           Next i
             End If
+            MyFONT.Dispose() : MyBrushRED.Dispose() : MyBrushORANGE.Dispose()
         End Sub
 
         Sub Draw_SlipSurface(ByRef g As Graphics, ByRef s As SlidingSurface,
@@ -253,6 +255,7 @@ Partial Module MOD_SlopeStabl
                              ByVal Xo As Double, ByVal Yo As Double)
             Dim MyPEN As New Pen(Color.Red) : MyPEN.Width = 2
             Draw_SlipSurface(g, s, MyG, Xo, Yo, MyPEN)
+            MyPEN.Dispose()
         End Sub
 
         Sub Draw_SlipSurface(ByRef g As Graphics, ByRef s As SlidingSurface,
@@ -301,6 +304,7 @@ Partial Module MOD_SlopeStabl
                 g.DrawLine(MyPEN, MyX, MyY, MyX, MyY2)
 
             End If
+            Myfont.Dispose() : MyBrush.Dispose() : MyBrushup.Dispose()
             'Joint Line
             Try
                 If s.SoilNailMassLine Is Nothing Then
@@ -308,6 +312,7 @@ Partial Module MOD_SlopeStabl
                 End If
                 Dim p As New Pen(Color.Green) : p.DashStyle = Drawing2D.DashStyle.Dash
                 s.SoilNailMassLine.Draw(g, CInt(Xo), CInt(Yo), MyG, p)
+                p.Dispose()
             Catch
             End Try
         End Sub
@@ -369,6 +374,7 @@ Partial Module MOD_SlopeStabl
                 End If
             Next i
 fine:
+            If MyPEN IsNot Nothing Then MyPEN.Dispose()
         End Sub
         Sub Draw_SlipSurfaceMSE(ByRef g As Graphics, ByRef s As SlidingSurface,
                              ByRef MyG As GraphSetting,
@@ -435,6 +441,7 @@ fine:
                 For i = 0 To LL - 1
                     myval = Round(min + i * Delta, 2)
                     Dim factMYC As Double = myval / 1.5
+                    MyBRUSH.Dispose()
                     MyBRUSH = New SolidBrush(Color.FromArgb(125, interpolatedColor(factMYC, myColor)))
                     MyYrow = MyY + MyH2 * i
                     g.FillRectangle(MyBRUSH, Myx2, MyYrow, LR, MyH2)
@@ -458,6 +465,7 @@ fine:
                 g.DrawString(myTitle, MyFont, MyBRUSHt, MyX - 5, MyY - 20)
             Catch ex As Exception
             End Try
+            MyBRUSH.Dispose() : MyBRUSHt.Dispose() : MyPEN.Dispose()
         End Sub
         Sub Draw_SlipSurfaceMSE_Box()
 
