@@ -55,15 +55,18 @@ Partial Module MOD_Buildings
             k = CInt(Math.Abs(X(1) - X(0)) * SCLx)
             ' After rotation the two ends can share one x, which would give a zero-width box; the
             ' thickness gives it width instead. Example: T = 0.4, SCLx = 100 shifts i by -20 and
-            ' sets k = 20.
+            ' sets k = 40.
             If k = 0 Then 'WE HAVE A LINE
                 i = CInt(i + -Me.T * SCLx / 2)
-                k = CInt((Me.T * SCLx / 2))
+                k = CInt((Me.T * SCLx))
             End If
             l = CInt(Me.H * SCLz)
             MyBrush.Color = Me.MyColor
             g.FillRectangle(MyBrush, i, j, k, l)
             g.DrawRectangle(MyPen, i, j, k, l)
+            MyPen.Dispose()
+            MyFont.Dispose()
+            MyBrush.Dispose()
         End Sub
 
         Overloads Sub Copy(ByRef B2 As BuildingWall)
@@ -139,9 +142,6 @@ Partial Module MOD_Buildings
         Public Sub DrawPlan(ByRef g As Graphics, ByRef MyN As Integer, ByRef MyG As MODgraphs.GraphSetting, ByRef MyXo As Integer, ByRef MyYo As Integer, ByRef SCLP As Double, ByRef MyI As MODprojectInfo.ProjectInformation, ByRef THETA As Double)
             Dim X(3), Y(3), Lunit, Lbuiding, signedtheta As Double, i, j, k As Integer
             Dim xp(3), yp(3) As Integer
-            Dim p As New System.Drawing.Drawing2D.GraphicsPath
-            Dim PENNA As New Pen(System.Drawing.Color.Black)
-            Dim MyBrush As New SolidBrush(Me.MyColor)
 
             '1)DRAW Footing area
             If Me.xb1 < MyG.Xmin Then Return
@@ -152,6 +152,9 @@ Partial Module MOD_Buildings
             If Me.yb1 < MyG.Ymin Then Return
             If Me.yb2 > MyG.Ymax Then Return
             If Me.yb2 < MyG.Ymin Then Return
+            Dim p As New System.Drawing.Drawing2D.GraphicsPath
+            Dim PENNA As New Pen(System.Drawing.Color.Black)
+            Dim MyBrush As New SolidBrush(Me.MyColor)
             X(0) = Me.xb1
             X(1) = Me.xb2
             Y(0) = Me.yb1
@@ -188,6 +191,9 @@ Partial Module MOD_Buildings
                 PENNA.Color = System.Drawing.Color.Gray
             End If
             g.DrawPath(PENNA, p)
+            p.Dispose()
+            PENNA.Dispose()
+            MyBrush.Dispose()
         End Sub
         ''' <summary>
         ''' Appends to E; any field added here must be read at the same place in
