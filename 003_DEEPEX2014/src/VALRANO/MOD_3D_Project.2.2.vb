@@ -259,14 +259,14 @@ Partial Module MOD_3D_Project
                     NewSegment.Z = TargetEL
                     ' For example, TargetEL 12.5 with i 0 gives "WL12.5_0".
                     NewSegment.Name = "WL" & TargetEL & "_" & i
-                    If W3(MyWales(i)).StartWalerIndex >= 0 Then
-                        ' Connected-wale links shift by the number of copied wales, e.g. with 4
-                        ' wales copied, a link to 2 becomes 6. Negative links are left untouched
-                        ' here.
-                        NewSegment.StartWalerIndex = W3(MyWales(i)).StartWalerIndex + NumbWales
+                    If W3(MyWales(i)).StartWalerIndex >= 0 AndAlso MyWales.Contains(W3(MyWales(i)).StartWalerIndex) Then
+                        ' Connected-wale links point to the copy of the linked wale at the new
+                        ' elevation. Negative links and links to wales off this level are left
+                        ' untouched here.
+                        NewSegment.StartWalerIndex = baseWalels + 1 + MyWales.IndexOf(W3(MyWales(i)).StartWalerIndex)
                     End If
-                    If W3(MyWales(i)).EndWalerIndex >= 0 Then
-                        NewSegment.EndWalerIndex = W3(MyWales(i)).EndWalerIndex + NumbWales
+                    If W3(MyWales(i)).EndWalerIndex >= 0 AndAlso MyWales.Contains(W3(MyWales(i)).EndWalerIndex) Then
+                        NewSegment.EndWalerIndex = baseWalels + 1 + MyWales.IndexOf(W3(MyWales(i)).EndWalerIndex)
                     End If
 
 
