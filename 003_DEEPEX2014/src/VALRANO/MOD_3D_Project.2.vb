@@ -62,8 +62,8 @@ Namespace DEEPEX2014
                 Dim MaxY As Double, MinY As Double
                 Dim MaxZ As Double, MinZ As Double
                 ' bReset is True only for the first FindMaxMinXY call, so the extents of NODES_VAR
-                ' and NODES combine. If both lists are empty the extents stay 0, and the point
-                ' returned is the origin.
+                ' and NODES combine. If both lists are empty and no surface or perimeter adds
+                ' extents, they stay 0 and the point returned is the origin.
                 Dim bReset As Boolean = True
                 If NODES_VAR.Count > 0 Then
 
@@ -74,11 +74,7 @@ Namespace DEEPEX2014
                     NODE.FindMaxMinXY(NODES, MaxX, MinX, MaxY, MinY, MaxZ, MinZ, bReset)
                     bReset = False
                 End If
-                Dim CP As New NODE3D
-                CP.X = 0.5 * (MaxX + MinX)
-                CP.Y = 0.5 * (MaxY + MinY)
-                ' Z is the lowest node elevation, not the mid-height.
-                CP.Z = MinZ 'just pick up the lowest
+
                 'have to look at slabs and surfaces 
                 If Surfaces3D.Count > 0 Then
                     If Surfaces3D(0).TopoPoints IsNot Nothing Then
@@ -98,6 +94,13 @@ Namespace DEEPEX2014
                         End If
                     End If
                 End If
+
+                Dim CP As New NODE3D
+                CP.X = 0.5 * (MaxX + MinX)
+                CP.Y = 0.5 * (MaxY + MinY)
+                ' The extents are passed to FindMaxMinXY's (min, max) parameters in (Max, Min)
+                ' order, so MinZ holds the highest elevation found: Z is the top, not the mid-height.
+                CP.Z = MinZ 'just pick up the lowest
 
                 ' Moves the point for viewing. With UnitSystem <= 1, Y drops by 100 and Z rises by
                 ' 50; with UnitSystem > 1, Y drops by 30 and Z rises by 15.
@@ -348,6 +351,7 @@ Namespace DEEPEX2014
                             bMerge = True
                         End If
                         If bMerge Then
+                            Dim TagsForDelete As New List(Of String)
                             For i = 0 To MyPairs.Count - 1
                                 ' Same rule as the plan pass: each node is handled either as a
                                 ' leader or as a follower, never both.
@@ -364,11 +368,13 @@ Namespace DEEPEX2014
                                     ' the follower iBor to the leader Index1.
                                     WallPerimeterRematchNodes(iBor, MyPairs(i).Index1)
                                     Perimeter3DrematchNodes(iBor, MyPairs(i).Index1)
+                                    If Not TagsForDelete.Contains(NODES(iBor).TAG) Then
+                                        TagsForDelete.Add(NODES(iBor).TAG)
+                                    End If
                                 Next
 
                                 MyPairs(i).Index1 = -1
                             Next
-                            Dim TagsForDelete As New List(Of String)
                             For i = 0 To MyPairs.Count - 1
                                 If MyPairs(i).Index1 < 0 Then Continue For
                                 For Each iBor As Integer In MyPairs(i).Index1Items
@@ -431,12 +437,12 @@ Namespace DEEPEX2014
                         If Not SegmentsForDelete.Contains(iSeg) Then SegmentsForDelete.Add(iSeg)
                     End If
                 Next
-                ' Every segment whose start and end share N1 is removed, not only those just
+                ' Every segment whose start and end share N1 and node kind is removed, not only those just
                 ' changed. Walking backward keeps the unvisited indices stable while segments are
                 ' removed.
                 iSeg = WP.SEGS.Count - 1
                 While iSeg >= 0
-                    If WP.SEGS(iSeg).StartPT.N1 = WP.SEGS(iSeg).EndPT.N1 Then
+                    If WP.SEGS(iSeg).StartPT.N1 = WP.SEGS(iSeg).EndPT.N1 And WP.SEGS(iSeg).StartPT.IsVAR = WP.SEGS(iSeg).EndPT.IsVAR Then
                         WP.RemoveSegment3D(iSeg, iWP, Me)
                     End If
                     iSeg = iSeg - 1
