@@ -160,7 +160,7 @@ Partial Module MOD_3D_Project
 
 
             If DS.Staging(0).S(0).Water.UseCustomSurface Then
-                If DS.Staging(0).S(NumStages).Water.CustomSurface IsNot Nothing Then
+                If DS.Stages(0).Water.CustomSurface IsNot Nothing Then
                     ModelDescription.Add("WatertableStartIrregular", "True")
 
                     Dim WaterMaybe As New List(Of Dictionary(Of String, Object))
