@@ -125,6 +125,7 @@ Partial Module MOD_3D_Project
                                 iIndexBad += 1
                                 ReDim Preserve Bad(iIndexBad)
                                 Bad(iIndexBad) = i
+                                GoTo 200
 
                             Catch ex As Exception
 
@@ -354,9 +355,9 @@ Partial Module MOD_3D_Project
 
             N = ZS.Count - 1
 
-            ' Only two or more distinct levels reach D3_L. With none or one, Z stays Nothing and
-            ' D3_L keeps its previous contents.
-            If N > 0 Then
+            ' Every distinct level reaches D3_L. With none, Z stays Nothing and D3_L becomes
+            ' Nothing, the no-level state its users test for.
+            If N >= 0 Then
                 ReDim Z(N)
                 For j As Integer = 0 To N
                     Z(j) = ZS(j)
@@ -373,6 +374,7 @@ Partial Module MOD_3D_Project
             Else
 
                 Z = Nothing
+                D3_L = Nothing
 
             End If
         End Sub
@@ -569,7 +571,7 @@ Partial Module MOD_3D_Project
                 ' P3.WaleSegments that ItemDelete would move. A segment above the deleted support
                 ' drops by one: with SPindex 2 deleted, levels 3 and 4 become 2 and 3.
                 If MyDX2.Count > 0 Then
-                    For Each iW As Integer In MyDX2
+                    For Each iW As Integer In MyDX2.Distinct()
                         F = P3.WaleSegments(iW)
                         If F.UseLoadingPatters Then
                             For Each l As WaleLoadingPattern In F.LoadingPatterns
