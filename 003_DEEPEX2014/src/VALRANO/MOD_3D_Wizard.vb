@@ -129,7 +129,7 @@ Partial Module MOD_3D_Wizard
                                 Next
 
                                 iCNT1 = NY1
-                                For I2 = NX1 - 1 To (NX1 - 1) / 2 + 1
+                                For I2 = NX1 - 1 To (NX1 - 1) / 2 + 1 Step -1
                                     iCNT1 -= 1
                                     ' This mirrors the far corner. The long-side offset is set so
                                     ' its distance from the end of L1 equals the short side's
@@ -169,7 +169,7 @@ Partial Module MOD_3D_Wizard
                                 Next
 
                                 iCNT5 = NX1
-                                For I2 = NY1 - 1 To (NY1 - 1) / 2 + 1
+                                For I2 = NY1 - 1 To (NY1 - 1) / 2 + 1 Step -1
                                     iCNT5 -= 1
                                     dx1(iCNT5) = L2 - (L1 - dy1(I2))
                                 Next
