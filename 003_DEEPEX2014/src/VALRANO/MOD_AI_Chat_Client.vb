@@ -396,7 +396,8 @@ Public Class MOD_AI_Chat_Client
                 End If
 
             Catch ex As Exception
-                ''do nothing
+                UserThreadID = ""
+                save_threadID()
             End Try
         End Using
 
@@ -589,11 +590,9 @@ Public Class MOD_AI_Chat_Client
         If DontSwitch Then
             UseReseptionistMessage = "(Don't Return &SWITCH&)"
         End If
-        ' VB strings do not treat backslash as an escape, so " \\n " inserts two backslashes and
-        ' an n. Inside the JSON string that reads as a literal backslash-n rather than a newline.
-        ' Double quotes become \". No other character is escaped, so tabs, other control
-        ' characters or a backslash not followed by a space reach the hand-built JSON as they are.
-        Dim messageContent As String = MessageToSend.Content.Replace(vbLf, " \\n ").Replace(vbCr, "").Replace(vbCrLf, "").Replace("\r", " ").Replace("\n", " \\n ").Replace("""", "\""").Replace("\ ", " ")
+        ' The content is JSON-escaped, so quotes, backslashes, line breaks, tabs and other control
+        ' characters are valid inside the hand-built JSON string.
+        Dim messageContent As String = JsonEncodedText.Encode(MessageToSend.Content, System.Text.Encodings.Web.JavaScriptEncoder.UnsafeRelaxedJsonEscaping).ToString()
         Dim jsonContent As String = "{ 
             ""role"": """ + MessageToSend.Role + """,
             ""content"": """ + messageContent + " " + UseReseptionistMessage + """
@@ -1031,6 +1030,7 @@ Public Class MOD_AI_Chat_Client
         Dim filestring As String = Pythondirectory & "Keys/GPT_Train.json"
 
         Dim resp As String = Add_Conv_To_Train_listmessages(UserThreadID)
+        If resp = "" Then Return
         Dim response_json = JObject.Parse(resp)
         Dim dataArray = response_json("data")
         Dim assistantID As String = ""
@@ -1059,11 +1059,11 @@ Public Class MOD_AI_Chat_Client
         End If
 
         ' Each saved conversation is one JSON object on one line: the assistant's instructions as
-        ' the system message, followed by the thread's messages in order. Only line breaks and
-        ' double quotes are escaped.
-        SingleTrainThread += "{" & Chr(34) & "role" & Chr(34) & ":" & Chr(34) & "system" & Chr(34) & ", " & Chr(34) & "content" & Chr(34) & ":" & Chr(34) + Deep_Assistant.instructions.Replace(vbLf, "\n").Replace(vbCr, "").Replace("""", "\""").Replace(vbCrLf, "\n") & Chr(34) & "}"
+        ' the system message, followed by the thread's messages in order. The text is
+        ' JSON-escaped, so each line stays valid JSON.
+        SingleTrainThread += "{" & Chr(34) & "role" & Chr(34) & ":" & Chr(34) & "system" & Chr(34) & ", " & Chr(34) & "content" & Chr(34) & ":" & Chr(34) + JsonEncodedText.Encode(Deep_Assistant.instructions, System.Text.Encodings.Web.JavaScriptEncoder.UnsafeRelaxedJsonEscaping).ToString() & Chr(34) & "}"
         For i As Integer = 0 To content.Count - 1
-            SingleTrainThread = SingleTrainThread & "," & "{" & Chr(34) & "role" & Chr(34) & ":" & Chr(34) & Roles(i) & Chr(34) & ", " & Chr(34) & "content" & Chr(34) & ":" & Chr(34) & content(i).Replace(vbLf, "\n").Replace(vbCr, "").Replace(vbCrLf, "\n").Replace("""", "\""") & Chr(34) & "}"
+            SingleTrainThread = SingleTrainThread & "," & "{" & Chr(34) & "role" & Chr(34) & ":" & Chr(34) & Roles(i) & Chr(34) & ", " & Chr(34) & "content" & Chr(34) & ":" & Chr(34) & JsonEncodedText.Encode(content(i), System.Text.Encodings.Web.JavaScriptEncoder.UnsafeRelaxedJsonEscaping).ToString() & Chr(34) & "}"
         Next
         SingleTrainThread = SingleTrainThread & "]}"
         If resp <> "" Then
@@ -1217,7 +1217,7 @@ Public Class MOD_AI_Chat_Client
 
         TimesMessageSent += 1
         ' Prepare the data URI for the PDF file
-        Dim modelString As String = assistant.Model
+        Dim modelString As String = If(assistant.Model, "")
 
         If modelString.Contains("gpt-4.1") Or modelString.Contains("gpt-4.1-mini") Or modelString.Contains("gpt-4o") Or modelString.Contains("gpt-5") Then
 
@@ -1228,8 +1228,8 @@ Public Class MOD_AI_Chat_Client
         Dim dataUri As String = "data:application/pdf;base64," & BASE64String
         modelString = "gpt-5"
         ' Prepare the request body
-        Dim assistantInstructions = assistant.instructions.Replace(vbLf, " \\n ").Replace(vbCr, "").Replace(vbCrLf, "").Replace("\r", " ").Replace("\n", " \\n ").Replace("""", "\""").Replace("\ ", " ")
-        Dim MessageToSendescaped As Object = MessageToSend.Replace(vbLf, " \\n ").Replace(vbCr, "").Replace(vbCrLf, "").Replace("\r", " ").Replace("\n", " \\n ").Replace("""", "\""").Replace("\ ", " ")
+        Dim assistantInstructions = If(assistant.instructions, "")
+        Dim MessageToSendescaped As Object = MessageToSend
         Dim requestBody As New Dictionary(Of String, Object) From {
                 {"model", modelString},
                 {
@@ -1288,6 +1288,9 @@ Public Class MOD_AI_Chat_Client
         Catch ex As Exception
             Dim failedAttempt As Object = 0
             Return Nothing
+        Finally
+            request.Dispose()
+            client.Dispose()
         End Try
     End Function
 End Class
