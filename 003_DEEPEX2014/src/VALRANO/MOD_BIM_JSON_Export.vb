@@ -397,16 +397,16 @@ Partial Module MOD_BIM_JSON_Export
                 Dim cutoffEnd As Double = 0.0
 
                 ' Trimming is skipped at 60° or more, where the tangent grows quickly. Example:
-                ' barSectionX = 0.1 m at 30° gives a shift of 0.1 · tan 30° = 0.058 m. Shifts
+                ' barPositionX = 0.1 m at 30° gives a shift of 0.1 · tan 30° = 0.058 m. Shifts
                 ' under 1 mm are dropped.
                 If Math.Abs(AngleCutStart) < 60.0 / 180.0 * Math.PI Then
-                    ' Only barSectionX feeds the shift. Top and bottom bars have barSectionX = 0,
-                    ' so their ends are never trimmed by the cut angle.
-                    cutoffStart = barSectionX * Math.Tan(AngleCutStart)
+                    ' barPositionX feeds the shift, so top and bottom bars are trimmed by their
+                    ' set centre offset.
+                    cutoffStart = barPositionX * Math.Tan(AngleCutStart)
                     If Math.Abs(cutoffStart) < 0.001 Then cutoffStart = 0.0
                 End If
                 If Math.Abs(AngleCutEnd) < 60.0 / 180.0 * Math.PI Then
-                    cutoffEnd = barSectionX * Math.Tan(AngleCutEnd)
+                    cutoffEnd = barPositionX * Math.Tan(AngleCutEnd)
                     If Math.Abs(cutoffEnd) < 0.001 Then cutoffEnd = 0.0
                 End If
                 barLocalStart += cutoffStart
