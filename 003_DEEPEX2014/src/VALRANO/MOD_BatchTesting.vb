@@ -485,7 +485,7 @@ Public Module MOD_BatchTesting
                     D.Rows(j).Cells(3).Style.BackColor = Color.Red
                     D.Rows(j).Cells(7).Style.BackColor = Color.Red
                 End If
-                If S(4, j).ToUpper = S(8, j).ToUpper Then
+                If UCase(S(4, j)) = UCase(S(8, j)) Then
                     D.Rows(j).Cells(4).Style.BackColor = Color.LightGreen
                     D.Rows(j).Cells(8).Style.BackColor = Color.LightGreen
                 Else
@@ -493,7 +493,7 @@ Public Module MOD_BatchTesting
                     D.Rows(j).Cells(8).Style.BackColor = Color.Red
                 End If
                 ' check others
-                If S(5, j).ToUpper = S(9, j).ToUpper Then
+                If UCase(S(5, j)) = UCase(S(9, j)) Then
                     D.Rows(j).Cells(5).Style.BackColor = Color.LightGreen
                     D.Rows(j).Cells(9).Style.BackColor = Color.LightGreen
                 Else
@@ -501,7 +501,7 @@ Public Module MOD_BatchTesting
                     D.Rows(j).Cells(9).Style.BackColor = Color.Red
                 End If
                 ' if Rmax agree - green
-                If S(6, j).ToUpper = S(10, j).ToUpper Then
+                If UCase(S(6, j)) = UCase(S(10, j)) Then
                     D.Rows(j).Cells(6).Style.BackColor = Color.LightGreen
                     D.Rows(j).Cells(10).Style.BackColor = Color.LightGreen
                 Else
