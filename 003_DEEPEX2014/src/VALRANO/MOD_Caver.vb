@@ -134,8 +134,8 @@ Module MOD_Caver
                     BASEMXPOS = AllowableMxPOS
                     BASEMXNEG = AllowableMxNEG
                     BASEPXPOS = BASEPX
-                    BASEPXNEG = BASEPX
-                    CapPX = BASEPXNEG
+                    BASEPXNEG = BASEMX
+                    CapPX = Math.Abs(BASEPXNEG)
                     FinalBMCap = BASEMXPOS
 
                     MCapNEG = 0.0R
@@ -338,7 +338,7 @@ Module MOD_Caver
                             MyMomentCapacity = Math.Abs(MxNEGtmp)
                         End If
                     End If
-                    ' The copies below are multiplied by 1 / MyFS, and CapOUTpos itself is not.
+                    ' The copies below and CapOUTpos are multiplied by 1 / MyFS.
                     ' For example, MyFS = 1.5 turns a capacity of 300 into 200. A MyFS of 0 gives
                     ' Infinity without an exception.
                     If Not MyFS = 1.0R Then
@@ -349,11 +349,12 @@ Module MOD_Caver
                         NEGBASECapBOT *= tmpcap
                         CapOUT *= tmpcap
                         MyMomentCapacity *= tmpcap
+                        CapOUTpos *= tmpcap
                     End If
                     Try
                         If MyAxialLoad >= 0.0R Then
-                            ' For a non-negative load the ratio and Pcap use CapOUTpos as the
-                            ' envelope returned it, before the 1 / MyFS factor. A negative load
+                            ' For a non-negative load the ratio and Pcap use CapOUTpos after
+                            ' the 1 / MyFS factor. A negative load
                             ' uses POSBASECapBOT, which has been factored. The ratio keeps the
                             ' load's sign, so a negative result adds nothing to a maximum that
                             ' starts at zero.
