@@ -76,6 +76,7 @@ Partial Module MOD_Concrete
             GRP.AddEllipse(Xo - BAR, Yo - BAR, 2 * BAR, 2 * BAR)
             GRP.CloseFigure()
         End If
+        MyBrush.Dispose()
     End Sub
     Public Sub CONC_COL_DetRebarXY(ByRef XR() As Double, ByRef YR() As Double, ByVal nR As Integer, ByVal rR As Double)
         Dim iR As Integer, AlphaR As Double
@@ -107,7 +108,7 @@ Partial Module MOD_Concrete
     End Function
     Public Function CIRCOL_Io(ByRef alpha As Double, ByRef D As Double) As Double
         Dim Io As Double
-        Io = (D ^ 4) * ((4 * alpha - Math.Sin(alpha)) / 64.0) / 4.0
+        Io = (D ^ 4) * ((4 * alpha - Math.Sin(4 * alpha)) / 64.0) / 4.0
         CIRCOL_Io = Io
     End Function
     Public Function CIRCOL_Xave(ByRef alpha As Double, ByRef D As Double) As Double
@@ -329,13 +330,13 @@ Part1:
             Next
 
             'compression block direct
-            ED = C1 * DD
+            ED = Dc / 2.0 - C1 * EX
             ' Acos needs |ED| <= Dc/2. A deeper stress block gives NaN for alpha and for the
             ' moment.
             alpha = Math.Acos(ED / (0.5 * Dc))
             Aseg = CIRCOL_Aseg(alpha, Dc)
             Xave = CIRCOL_Xave(alpha, Dc)
-            CC = 0.85 * Aseg * epsilon / Eo
+            CC = 0.85 * Aseg * Fc * (epsilon / Eo) * MyI.ConvAE * MyI.ConvE
 
             'sum moments about j
             For i = 0 To nR
@@ -457,7 +458,7 @@ Part1:
         Atemp = A
         ConvLD = MyI.ConvLD
         ConvAEFC = MyI.ConvE / MyI.ConvEA
-        If P = 0 Then
+        If P = 0 And M = 0 Then
             MyMin = P / Atemp
             MyMax = MyMin
         Else
@@ -533,9 +534,9 @@ Part1:
         AreaPIPE = Math.PI / 4.0 * (OD ^ 2.0 - (OD - 2.0 * Tpipe) ^ 2.0)
         ' The steel pipe is modelled as extra bars. Its wall area is split into about
         ' AreaPIPE/Tpipe strips placed on the mid-wall radius (OD - Tpipe)/2. Example: OD = 20,
-        ' Tpipe = 0.5 gives AreaPIPE = 30.63, a count of 61, and 30.63 / 62 = 0.494 per strip.
+        ' Tpipe = 0.5 gives AreaPIPE = 30.63, a count of 61, and 30.63 / 61 = 0.502 per strip.
         nRp = CInt(AreaPIPE / Tpipe)
-        drp = AreaPIPE / (nRp + 1) 'DRP
+        drp = AreaPIPE / nRp 'DRP
         nRp = nRp - 1
         ReDim XRp(nRp)
         ReDim YRp(nRp)
@@ -543,13 +544,13 @@ Part1:
         For iR = 0 To nRp
             ARp(iR) = drp
         Next
-        CONC_COL_DetRebarXY(XRp, YRp, nRp, (OD - Tpipe) / 2.0)
+        CONC_COL_DetRebarXY(XRp, YRp, nRp + 1, (OD - Tpipe) / 2.0)
         ' ReDim Preserve keeps the rebar entries and appends the strips after them. With nREB = 0,
         ' AR starts unallocated and ends up holding only strips.
         ReDim Preserve XR(nR1 + nRp + 1)
         ReDim Preserve YR(nR1 + nRp + 1)
         ReDim Preserve AR(nR1 + nRp + 1)
-        For iR = nR1 + 1 To nR1 + nRp
+        For iR = nR1 + 1 To nR1 + nRp + 1
             I2 = iR - nR1 - 1
             XR(iR) = XRp(I2)
             YR(iR) = YRp(I2)
@@ -617,7 +618,7 @@ Part1:
                 FFarea = 0.0 'SLAB SHEAR IS NOT NEEDED
             End If
         Else
-            Wres.Shear_MinSpaceV = Fconv.D + W.Diaphragm(0).Rv.D
+            Wres.Shear_MinSpaceV = ConvN + W.Diaphragm(0).Rv.D
         End If
 
         Wres.Shear_MinShearAreaCode = FFarea
