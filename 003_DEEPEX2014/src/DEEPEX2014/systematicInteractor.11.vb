@@ -415,7 +415,7 @@ Partial Friend Class systematicInteractor
                 Active_lws(1) = True
             End If
         End If
-        If Pluggedlw Then
+        If Pluggedlw AndAlso walls.Count > 0 Then
             Active_lws(0) = True
         End If
         For i = 0 To walls.Count - 1
