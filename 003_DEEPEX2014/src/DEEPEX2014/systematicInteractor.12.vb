@@ -29,7 +29,7 @@ Partial Friend Class systematicInteractor
         ' With the water plugged on the right and a lining in use, any element whose centroid lies
         ' strictly between the first wall and the second wall gets no water load. With one wall,
         ' the class field right is used as the second bound.
-        If DS.Stages(stg).WaterIsPluggedRight = True Then
+        If DS.Stages(stg).WaterIsPluggedRight = True AndAlso walls.Count > 0 Then
             Dim waterybeg As Double = walls(0).xwI
             Dim rightpp As Double = right
             If walls.Count > 1 Then rightpp = walls(1).xwI
