@@ -226,13 +226,13 @@ Partial Friend Class systematicInteractor
             Dim WaterPressDropR(walls.Count - 1) As Boolean
             ' Plugging the water on the right drops the water pressure on the right of the first
             ' wall and on the left of the second wall. Plugging it on the left drops the pressure
-            ' on the left of the first wall. With either flag set, at least one wall must exist,
-            ' or index 0 is out of range.
-            If DS.Stages(stg).WaterIsPluggedRight Then
+            ' on the left of the first wall. With no wall (gravity walls only) neither flag marks
+            ' anything.
+            If DS.Stages(stg).WaterIsPluggedRight AndAlso walls.Count > 0 Then
                 WaterPressDropR(0) = True
                 If walls.Count > 1 Then WaterPressDropL(1) = True
             End If
-            If DS.Stages(stg).WaterIsPluggedLeft Then WaterPressDropL(0) = True
+            If DS.Stages(stg).WaterIsPluggedLeft AndAlso walls.Count > 0 Then WaterPressDropL(0) = True
             For j = 0 To walls.Count - 1
                 Dim WallIndex As Integer = walls(j).WallIndex
                 Dim wt As Double = DS.Staging(WallIndex).MyWall.W
