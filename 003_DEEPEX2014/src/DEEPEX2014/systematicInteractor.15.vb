@@ -438,6 +438,8 @@ Partial Class systematicInteractor
                     Soilresults(Nums + 1, 0) = Ds.ProjectInfo.ConvLD * line(0)
                     Soilresults(Nums + 1, 1) = Ds.ProjectInfo.ConvLD * line(1)
                 Catch ex As Exception
+                    oSr.Close()
+                    Throw
                 End Try
             Next
             oSr.Close()
