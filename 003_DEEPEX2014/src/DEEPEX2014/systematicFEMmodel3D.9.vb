@@ -475,16 +475,15 @@ Partial Class systematicFEMmodel3D
         If myMatchItems.Count = 0 Then Exit Sub
 
 
-        Dim tbmPressure As Double = 0
+        Dim tbmPressure(nST) As Double
         Dim ActiveState(nST) As Boolean
         Dim taggedSTAGE As Boolean = False
 
         For Each STend As ItemStageProperties In myMatchItems
             ' Stages beyond nST are skipped because ActiveState has only indices 0 to nST.
             If STend.MyN <= nST Then
-                ' One pressure serves all flagged stages. It is the value of the last qualifying
-                ' stage in list order.
-                tbmPressure = STend.InternalPressure
+                ' Each flagged stage keeps its own pressure.
+                tbmPressure(STend.MyN) = STend.InternalPressure
                 ActiveState(STend.MyN) = True
                 taggedSTAGE = True
             End If
@@ -499,7 +498,11 @@ Partial Class systematicFEMmodel3D
                 myNODES.Add(New FEnode3D(nodeIDcounter, Fe3.xp(i), Fe3.yp(i), Fe3.zp(i), 0))
             Next
 
-            Dim mySurcharge As FEplaneloadSoil3D = AddSurchargeForTBMpressureAtSlab(Fe3, tbmPressure, ActiveState, nodeIDcounter)
+            ' Built for a unit pressure, then scaled by each stage's own pressure.
+            Dim mySurcharge As FEplaneloadSoil3D = AddSurchargeForTBMpressureAtSlab(Fe3, 1, ActiveState, nodeIDcounter)
+            For iST = 0 To nST
+                mySurcharge.qx(iST) *= tbmPressure(iST) : mySurcharge.qy(iST) *= tbmPressure(iST) : mySurcharge.qz(iST) *= tbmPressure(iST)
+            Next
             planeLoadsSoil.Add(mySurcharge)
         End If
 
