@@ -868,6 +868,8 @@ ByVal MyI As ProjectInformation, ByVal SCLLOAD As Double, ByRef ShowTransparentB
                 DrawMark(g, MyX, MyY, MyLEADERdatag)
 
             End With
+            MyPen.Dispose()
+            MyBrush.Dispose()
         End Sub
 
         ' selection of forces when tension and for cases -be aware that here the forces shown correspond also to the ones shown on drawing
