@@ -54,13 +54,13 @@ Partial Friend Class systematicInteractor
         count = 0
 
         ' count walks gravitywalls and r walks walls, each in DS.Staging order, and each advances
-        ' even when its wall is inactive. The two lists must be built in that same order, split by
-        ' UseRT_Wall.
+        ' even when its wall is inactive. The two lists must be built in that same order, split as
+        ' addWalls splits them.
         For i = 0 To DS.Staging.Count - 1
 
 
             'walls
-            If DS.Staging(i).MyWall.UseRT_Wall Then
+            If DS.Staging(i).MyWall.UseRT_Wall And ((DS.Staging(i).RT_Wal.GeneralType = MOD_Walls.eWallGeneralType.MONOLITHIC) Or (DS.Staging(i).RT_Wal.GeneralType = MOD_Walls.eWallGeneralType.DIAPHRAGM)) Then
                 If DS.Staging(i).S(stg).AnyWallIsActive Then
                     ' Walls and gravity walls are only ever set True in this method.
                     gravitywalls(count).active = True
