@@ -227,9 +227,9 @@ Public Class ESTform_FpeakFromDR_Bolton
         End Try
     End Sub
     ''' <summary>
-    ''' Both Validating handlers run on TXT_DFR, which limits it to 0 to 100.
+    ''' The relative density in TXT_DR is limited to 0 to 100.
     ''' </summary>
-    Private Sub TXT_PAR_Validating(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles TXT_DFR.Validating
+    Private Sub TXT_PAR_Validating(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles TXT_DR.Validating
         Try
             ValidateNumber(sender)
             Dim value As Double = sender.text

@@ -213,7 +213,7 @@ Public Class ESTform_FrPeakSchmertmann
 
     End Sub
 
-    Private Sub TXT_PAR_Validating(sender As Object, e As CancelEventArgs) Handles TXT_FRpeak.Validating
+    Private Sub TXT_PAR_Validating(sender As Object, e As CancelEventArgs) Handles TXT_DR.Validating
         Try
             ValidateNumber(sender)
             Dim PValue As Double = CDbl(sender.text)
