@@ -221,7 +221,7 @@ Public Class FRM_NodesVAR
         NDS_VAR.RemoveAt(R)
         If R = N Then
           MyCellY = N - 1
-          Call Array_RemoveItem(iOriginalV, N - 1)
+          Call Array_RemoveItem(iOriginalV, N)
         Else
           MyCellY = R
           Call Array_RemoveItem(iOriginalV, R)
