@@ -78,4 +78,25 @@ Public Class Mends88CTests
         Dim contact As List(Of FENode) = pile.getNodesIdLineNotequal(0.0, 0.0, 0.0, -4.0, nodes)
         Assert.Equal({-1.0, -2.0, -3.0, -4.0}, contact.Select(Function(n) n.y).OrderByDescending(Function(y) y).ToArray)
     End Sub
+
+    <Fact>
+    Public Sub DeleteRemovesTheSelectedPointLoad()
+        ' three loads, the first one selected: Delete removes it, from the list too
+        Dim setup As New FormHandlersTests()
+        Dim old = MOD_3D_Project.Project3D.PointLoads
+        MOD_3D_Project.Project3D.PointLoads = {New MOD_Surcharges.PointLoad(0, "Q-A"), New MOD_Surcharges.PointLoad(0, "Q-B"), New MOD_Surcharges.PointLoad(0, "Q-C")}
+        Try
+            FormHandlersTests.OpenDialog("FRM_3DPointLoads",
+                Sub(f)
+                    Dim lst As ListBox = FormHandlersTests.M(f, "LST")
+                    lst.SelectedIndex = 0
+                    GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(FormHandlersTests.M(f, "BTNdelete"), {EventArgs.Empty})
+                    Dim U As MOD_Surcharges.PointLoad() = FormHandlersTests.M(f, "Utemp")
+                    Assert.Equal({"Q-B", "Q-C"}, U.Select(Function(q) q.Name).ToArray)
+                    Assert.Equal({"Q-B", "Q-C"}, lst.Items.Cast(Of String).ToArray)
+                End Sub, 0, 2)
+        Finally
+            MOD_3D_Project.Project3D.PointLoads = old
+        End Try
+    End Sub
 End Class
