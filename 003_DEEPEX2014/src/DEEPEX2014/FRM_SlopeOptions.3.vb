@@ -19,7 +19,7 @@ Partial Public Class FRM_SlopeOptions
 
         If IsNumber Then
             Dim nDiv As Long = sender.Text
-            If nDiv < 0 Then
+            If CDbl(sender.Text) < 0 Then
                 Throw New Exception("Enter a positive value")
             End If
         End If
