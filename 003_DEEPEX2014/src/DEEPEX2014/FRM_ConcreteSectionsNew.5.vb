@@ -670,9 +670,8 @@ Partial Public Class FRM_ConcreteSectionsNew
         If Not IsNum Then
             Throw New Exception("Enter a numeric value")
         Else
-            ' The text is converted to a whole number before the sign check.
             Dim n As Long = sender.Text
-            If n < 0 Then
+            If CDbl(sender.Text) < 0 Then
                 Throw New Exception("Enter a positive value")
             End If
         End If
