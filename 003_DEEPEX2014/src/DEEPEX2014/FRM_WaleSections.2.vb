@@ -499,10 +499,8 @@ NextI:
 
         End If
         If IsNumeric(sender.Text) Then
-            ' The sign check uses the value converted to Long, so a fraction is rounded before it
-            ' is compared with zero.
             Dim X As Long = sender.Text
-            If X < 0 Then
+            If CDbl(sender.Text) < 0 Then
                 Throw New System.Exception("Enter a positive value")
             End If
         Else
