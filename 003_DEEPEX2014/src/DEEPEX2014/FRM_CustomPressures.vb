@@ -524,10 +524,8 @@ Public Class FRM_CustomPressures
         End If
 
         If bl Then
-            ' Assigning the text to a Long rounds it before the sign check. For example, "-0.2"
-            ' becomes 0 and passes, while "-0.6" becomes -1 and is rejected.
             Dim d As Long = sender.Text
-            If d < 0 Then
+            If CDbl(sender.Text) < 0 Then
                 Throw New Exception("Enter a positive value")
             End If
         End If
