@@ -367,10 +367,8 @@ Partial Public Class FRM_ModSupport
         End If
 
         If d Then
-            ' The text is converted to a whole number before the sign test, so a value such as
-            ' -0.4 becomes 0 and passes.
             Dim z As Long = sender.Text
-            If z < 0 Then
+            If CDbl(sender.Text) < 0 Then
                 Throw New Exception("Enter a positive value")
             End If
         End If
