@@ -141,7 +141,7 @@ Public Class FRM_Prescribed
                 Throw New Exception("Enter a numeric value")
             ElseIf result Then
                 Dim myVal As Long = sender.Text
-                If myVal < 0 Then
+                If CDbl(sender.Text) < 0 Then
                     Throw New Exception("Enter a positive value")
                 End If
             End If
