@@ -232,11 +232,8 @@ Partial Public Class FRM_HelicalPileSupport
                 Throw New Exception("Enter a numeric value")
             End If
             If NUM Then
-                ' Conversion to Long rounds to the nearest whole number, so -0.4 becomes 0 and is
-                ' accepted while -0.6 becomes -1 and is rejected. Values beyond the Long range
-                ' throw, and the calling handler shows that message.
                 Dim MyNumber As Long = sender.Text
-                If MyNumber < 0 Then
+                If CDbl(sender.Text) < 0 Then
                     Throw New Exception("Enter a positive value")
                 End If
             End If
