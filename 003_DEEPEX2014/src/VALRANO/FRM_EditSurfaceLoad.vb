@@ -218,6 +218,7 @@ Public Class FRM_EditSurfaceLoad
             ShowDialog()
             If GetValues = True Then
                 GetSurchargeForm(.DesignSections(nSectionCur).Surcharges(MyCurrentSP), MyStage)
+                UpdateBitmapsNow(.DesignSections, False, nSectionCur)
                 ' Links are examined only after the edited surcharge is in the project.
                 ExamineAllLinks(nSectionCur, .DesignSections)
             End If
@@ -449,7 +450,7 @@ Public Class FRM_EditSurfaceLoad
     End Sub
     ''' <summary>
     ''' If results already exist, the user must confirm resetting them. Choosing Cancel still closes
-    ''' the dialog with GetValues False, so the edits are dropped. Bitmaps are refreshed either way.
+    ''' the dialog with GetValues False, so the edits are dropped.
     ''' </summary>
     Private Sub BTNOk_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BTNOk.Click
         'control
@@ -474,7 +475,6 @@ Public Class FRM_EditSurfaceLoad
             Else
                 GetValues = True
             End If
-            UpdateBitmapsNow(.DesignSections, False, nSectionCur)
             Me.Hide()
         End With
     End Sub
