@@ -563,10 +563,10 @@ Public Class FRM_CustomPressures
             Dim msg As String
             Dim imax As Int32
             Dim imin As Int32
-            ' The upper limit is the larger of the To value and Nstages. Text in the To box that
+            ' The upper limit is the smaller of the To value and Nstages. Text in the To box that
             ' cannot be converted throws and cancels validation.
             imax = CInt(TXT_Pr2.Text)
-            imax = Math.Max(imax, Project3D.DesignSections(nSectionCur).Nstages)
+            imax = Math.Min(imax, Project3D.DesignSections(nSectionCur).Nstages)
             imin = 0
             If newValue < imin Or newValue > imax Then
                 msg = "Enter a stage between " & CStr(imin) & " and " & CStr(imax)
