@@ -48,7 +48,7 @@ Partial Public Class FRM_UserConcreteSection
             Next
 
             SS = "Rebar Designation is not available." & vbCrLf
-            SS = "Enter Appropriate Rebar Designation."
+            SS = SS & "Enter Appropriate Rebar Designation."
             Throw New Exception(SS)
 
         Catch ex As Exception
@@ -88,7 +88,7 @@ Partial Public Class FRM_UserConcreteSection
 
             Next
             SS = "Rebar Designation is not available." & vbCrLf
-            SS = "Enter Appropriate Rebar Designation."
+            SS = SS & "Enter Appropriate Rebar Designation."
 
             Throw New Exception(SS)
 
