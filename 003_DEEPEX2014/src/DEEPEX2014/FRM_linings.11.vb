@@ -178,7 +178,7 @@ Partial Public Class FRM_linings
                     ' The values are compared at 3 decimals to ignore rounding noise. Only when
                     ' the scaled beam depth no longer matches W is Swater reset to W and Sact
                     ' re-clamped between Swater and S.
-                    If (System.Math.Round((MyW1(nLST).Beam.D * Project3D.GeneralInfo.RoundDX), 3) <> System.Math.Round(MyW1(nLST).W, 3)) Then
+                    If (System.Math.Round((MyW1(nLST).Beam.D / RoundDaCalc), 3) <> System.Math.Round(MyW1(nLST).W, 3)) Then
                         MyW1(nLST).Swater = MyW1(nLST).W
                         MyW1(nLST).Sact = Math.Max(MyW1(nLST).Sact, MyW1(nLST).Swater)
                         MyW1(nLST).Sact = Math.Min(MyW1(nLST).Sact, MyW1(nLST).S)
