@@ -313,7 +313,7 @@ Partial Public Class FRM_linings
             ' The GFRP and rebar panels are never shown together.
             If W.UsesRebarMAT Then
                 PAN_GFRP.Visible = wSEC.UseGFRP
-                PAN_RebarMAT.Visible = Not PAN_GFRP.Visible
+                PAN_RebarMAT.Visible = Not wSEC.UseGFRP
             Else
                 PAN_RebarMAT.Visible = False
                 PAN_GFRP.Visible = False
