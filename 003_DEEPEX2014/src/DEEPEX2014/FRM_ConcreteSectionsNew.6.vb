@@ -281,7 +281,7 @@ Partial Public Class FRM_ConcreteSectionsNew
                 End If
             Next
             r = "Rebar Designation is not available." & vbCrLf
-            r = "Enter Appropriate Rebar Designation."
+            r = r & "Enter Appropriate Rebar Designation."
             Throw New Exception(r)
 
         Catch ex As Exception
@@ -328,7 +328,7 @@ Partial Public Class FRM_ConcreteSectionsNew
                 End If
             Next
             r = "Rebar Designation is not available." & vbCrLf
-            r = "Enter Appropriate Rebar Designation."
+            r = r & "Enter Appropriate Rebar Designation."
             Throw New Exception(r)
 
         Catch ex As Exception
@@ -363,7 +363,7 @@ Partial Public Class FRM_ConcreteSectionsNew
                 End If
             Next
             r = "Rebar Designation is not available." & vbCrLf
-            r = "Enter Appropriate Rebar Designation."
+            r = r & "Enter Appropriate Rebar Designation."
             Throw New Exception(r)
 
         Catch ex As Exception

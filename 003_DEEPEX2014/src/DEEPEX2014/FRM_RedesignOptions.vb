@@ -1018,7 +1018,7 @@ Public NotInheritable Class FRM_RedesignOptions
                 End If
             Next
             strn = "Rebar Designation is not available." & vbCrLf
-            strn = "Enter Appropriate Rebar Designation."
+            strn = strn & "Enter Appropriate Rebar Designation."
             Throw New System.Exception(strn)
         Catch ex As Exception
             e.Cancel = True

@@ -525,7 +525,7 @@ Public Class FRM_SlabSections
                 If StrComp(S1, CBX_Rx.Items.Item(j), vbTextCompare) = 0 Then Exit Try
             Next
             S1 = "Rebar Designation is not available." & vbCrLf
-            S1 = "Enter Appropriate Rebar Designation."
+            S1 = S1 & "Enter Appropriate Rebar Designation."
             Throw New Exception(S1)
         Catch ex As Exception
             e.Cancel = True
@@ -562,7 +562,7 @@ Public Class FRM_SlabSections
                 If StrComp(S1, CBX_Ry.Items.Item(j), vbTextCompare) = 0 Then Exit Try
             Next
             S1 = "Rebar Designation is not available." & vbCrLf
-            S1 = "Enter Appropriate Rebar Designation."
+            S1 = S1 & "Enter Appropriate Rebar Designation."
             Throw New Exception(S1)
         Catch ex As Exception
             e.Cancel = True

@@ -102,7 +102,7 @@ Partial Public Class FRM_linings
 
             If Not Found Then
                 Z_Rebar = "Rebar Designation is not available." & vbCrLf
-                Z_Rebar = "Enter Appropriate Rebar Designation."
+                Z_Rebar = Z_Rebar & "Enter Appropriate Rebar Designation."
                 Throw New Exception(Z_Rebar)
             End If
         Catch ex As Exception
@@ -155,7 +155,7 @@ Partial Public Class FRM_linings
 
             If Not Found Then
                 Z_Rebar = "Rebar Designation is not available." & vbCrLf
-                Z_Rebar = "Enter Appropriate Rebar Designation."
+                Z_Rebar = Z_Rebar & "Enter Appropriate Rebar Designation."
                 Throw New Exception(Z_Rebar)
                 Exit Sub
             End If
