@@ -174,7 +174,7 @@ Partial Module MOD_3D_Project
             If DS.Staging(0).S(NumStages).Water.UseCustomSurface Then
 
 
-                If DS.Staging(0).S(NumStages).Water.UseCustomSurface Then
+                If DS.Staging(0).S(NumStages).Water.CustomSurface IsNot Nothing Then
                     ModelDescription.Add("WatertableFinalIrregular", "True")
 
                     Dim WaterMaybe As New List(Of Dictionary(Of String, Object))
