@@ -99,7 +99,7 @@ Public Class Gr3D_Ibeam
            wireoffset, _
            color2, _
            vertexId, indexid, wireindexid, _
-           New Single() {x1 - x2, y1 - y2, z1 - z2})
+           New Single() {x2 - x1, y2 - y1, z2 - z1})
 
         Return graphics
 
@@ -172,7 +172,7 @@ Public Class Gr3D_Ibeam
         Dim ind() As Integer
         Dim wireind() As Integer
 
-        ' nsec points from point 2 toward point 1; both end faces receive this same direction.
+        ' nsec points away from the other end, so each end face gets an outward direction.
         normalizeVector(nsec)
 
         a = SectionVerticesHS(xc, yc, zc, lcx, lcy, lcz, thetax, thetay, thetaz)
