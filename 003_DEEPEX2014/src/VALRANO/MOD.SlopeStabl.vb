@@ -390,6 +390,7 @@ fine:
             Dim factMYC As Double = s.FSrot / 1.5
             Dim MyPEN As New Pen(Color.FromArgb(125, interpolatedColor(factMYC, myColor)))
             Draw_SlipSurface(g, s, MyG, Xo, Yo, MyPEN)
+            MyPEN.Dispose()
         End Sub
 
         Shared Sub DrawShadeMeasureWithInterColorUpperLimit1(ByRef g As Graphics, ByRef MyX As Integer, ByRef MyY As Integer, ByRef MyW As Integer, ByRef MyH As Integer, ByRef myTitle As String, ByRef MyFont As Font)
