@@ -4,8 +4,8 @@ Imports DEEPEX2014.MOD_FloodLoads
 Imports DEEPEX2014.MOD_Wales3D
 
 ''' <summary>
-''' Support levels, copied wale levels and the debris impact load of the flood settings (issue 88,
-''' group g).
+''' Support levels, copied wale levels, the flood settings' debris loads and an edge-on building
+''' wall (issue 88, group g).
 ''' </summary>
 Public Class Mends88GTests
 
@@ -85,5 +85,20 @@ Public Class Mends88GTests
         Dim user = FlowPressure(DS, FloodAnalysisSettings.DebrisDamning_User, 0.35)
         Assert.True(none > 0 AndAlso asce > none, none & " " & asce)
         Assert.Equal((asce - none) / 2, user - none, 9)
+    End Sub
+
+    <Fact>
+    Public Sub EdgeOnBuildingWallIsDrawnCentredAtItsThickness()
+        ' both ends at x 0.5 after rotation: a 0.4 thick wall at 100 px per unit spans x 30 to 70
+        Dim W As New MOD_Buildings.BuildingWall(0) With {.xb1 = 0.5, .xb2 = 0.5, .T = 0.4, .H = 0.5, .zb = 0.0, .MyColor = Drawing.Color.Red}
+        W.IsActive(0) = True
+        Dim G As New MODgraphs.GraphSetting With {.Xmin = 0, .Ymax = 1}
+        Using bmp As New Drawing.Bitmap(100, 100), gr = Drawing.Graphics.FromImage(bmp)
+            gr.Clear(Drawing.Color.White)
+            W.Draw_Rotated(0, gr, G, 100.0, 100.0, 0, 0, False, 0.0, 0.0, 0.0)
+            Assert.Equal(Drawing.Color.Red.ToArgb, bmp.GetPixel(60, 75).ToArgb)
+            Assert.Equal(Drawing.Color.Red.ToArgb, bmp.GetPixel(40, 75).ToArgb)
+            Assert.Equal(Drawing.Color.White.ToArgb, bmp.GetPixel(75, 75).ToArgb)
+        End Using
     End Sub
 End Class
