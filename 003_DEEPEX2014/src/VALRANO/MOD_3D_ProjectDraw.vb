@@ -279,7 +279,7 @@ Partial Module MOD_3D_ProjectDraw
                     P(j).X = xo + (b.PT(j).X - MyG.Xmin) * MyG.ScaleX
 
                     ' Y is flipped so that world Ymax maps to the top pixel row at yo.
-                    P(j).Y = yo + (MyG.Ymax - b.PT(j).Y) * MyG.ScaleX
+                    P(j).Y = yo + (MyG.Ymax - b.PT(j).Y) * MyG.ScaleY
                 Next
 
                 GRP.AddLines(P)
@@ -322,7 +322,7 @@ Partial Module MOD_3D_ProjectDraw
             ' Service level 0 gives pure green and the last level gives pure red. Example: with 3
             ' levels, level 1 gives a ratio of 0.5, and 127.5 rounds to even, so red and green are
             ' both 128.
-            MyRatio = tp.MyServiceLevel / (P3.TransportServiceLevels.Count - 1)
+            If P3.TransportServiceLevels.Count <> 1 Then MyRatio = tp.MyServiceLevel / (P3.TransportServiceLevels.Count - 1)
             MyRed = 255 * MyRatio
             MyGreen = 255 - 255 * MyRatio
 
