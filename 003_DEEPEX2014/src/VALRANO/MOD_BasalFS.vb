@@ -436,6 +436,8 @@ skipC:
             ' Reassigning MyFont here does not change the caller's font because the parameter is
             ' ByVal.
             MyFont = New Font("Arial", 10, FontStyle.Bold)
+            SB.Dispose()
+            SB = New Drawing.SolidBrush(Drawing.Color.Red)
 
             For i = 0 To S1
                 myS = "FS= 2.0"
@@ -446,14 +448,16 @@ skipC:
                     myH = HtoExc(i)
                 End If
                 myS = "FS= " & Math.Round(fs(i), 3)
-                SB = New Drawing.SolidBrush(Drawing.Color.Red)
 
                 py = MyYo + (GR1.Ymax - myH) * yScale - 10
                 If myH <= GR1.Ymax And myH >= GR1.Ymin Then g.DrawString(myS, MyFont, SB, px, py)
             Next
+            MyFont.Dispose()
         Catch ex As Exception
 
         End Try
+        SB.Dispose()
+        p.Dispose()
 
     End Sub
 
