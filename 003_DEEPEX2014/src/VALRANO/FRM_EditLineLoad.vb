@@ -227,7 +227,7 @@ Public Class FRM_EditLineLoad
     End Sub
     ''' <summary>
     ''' The integer conversion rounds, for example "2.6" to 3, and the rounded value is written back
-    ''' to the box. The upper bound is the larger of TXT_Pr2 and Nstages.
+    ''' to the box. The upper bound is the smaller of TXT_Pr2 and Nstages.
     ''' </summary>
     Private Sub TXT_Pr1_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles TXT_Pr1.Validating
         Try
@@ -237,7 +237,7 @@ Public Class FRM_EditLineLoad
             sender.text = N
             MaxN = TXT_Pr2.Text
             With Project3D
-                MaxN = Math.Max(MaxN, .DesignSections(nSectionCur).Nstages)
+                MaxN = Math.Min(MaxN, .DesignSections(nSectionCur).Nstages)
                 MinN = 0
                 If N < MinN Or N > MaxN Then
                     Dim Mymessage As String
