@@ -301,8 +301,8 @@ Public Class FRM_EditSurfaceLoad
         ErrorProvider1.SetError(sender, "")
     End Sub
     ''' <summary>
-    ''' The start stage must lie in [0, max(TXT_Pr2, Nstages)]. Example: Pr2=3 and Nstages=5 allow 0
-    ''' to 5.
+    ''' The start stage must lie in [0, min(TXT_Pr2, Nstages)]. Example: Pr2=3 and Nstages=5 allow 0
+    ''' to 3.
     ''' </summary>
     Private Sub TXT_Pr1_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles TXT_Pr1.Validating
         Try
@@ -316,7 +316,7 @@ Public Class FRM_EditSurfaceLoad
             'changed 5/12/23, NSTage is the maximum, the count of stages is NSTages + 1. The last stage is 0% of H
             MyMax = CInt(TXT_Pr2.Text)
             With Project3D
-                MyMax = Math.Max(MyMax, .DesignSections(nSectionCur).Nstages)
+                MyMax = Math.Min(MyMax, .DesignSections(nSectionCur).Nstages)
             End With
             MyMin = 0
             If v < MyMin Or v > MyMax Then
