@@ -245,7 +245,7 @@ Partial Class FRM_Footing
                 End If
             Next
             enteredvalue = "Rebar Designation is not available." & ControlChars.NewLine
-            enteredvalue = "Enter Appropriate Rebar Designation."
+            enteredvalue = enteredvalue & "Enter Appropriate Rebar Designation."
             Throw New Exception(enteredvalue)
 
         Catch ex As Exception

@@ -83,7 +83,7 @@ Partial Public Class FRM_WaleSections
             Next
 
             myval = "Rebar Designation is not available." + vbCrLf
-            myval = "Enter Appropriate Rebar Designation."
+            myval = myval + "Enter Appropriate Rebar Designation."
             Throw New Exception(myval)
         Catch ex As Exception
             e.Cancel = True
@@ -114,7 +114,7 @@ Partial Public Class FRM_WaleSections
                 If StrComp(myval, myStr, CompareMethod.Text) = 0 Then Exit Try
             Next
             myval = "Rebar Designation is not available." + vbCrLf
-            myval = "Enter Appropriate Rebar Designation."
+            myval = myval + "Enter Appropriate Rebar Designation."
             Throw New Exception(myval)
         Catch ex As Exception
             e.Cancel = True

@@ -135,7 +135,7 @@ Partial Public Class FRM_Wall
             ' return a message just once
             If bar > CBX_Rbot.Items.Count - 1 Then
                 sval = "Rebar Designation is not available." + Chr(13) + Chr(10)
-                sval = "Enter Appropriate Rebar Designation."
+                sval = sval + "Enter Appropriate Rebar Designation."
                 Throw New Exception(sval)
             End If
         Catch ex As Exception
@@ -178,7 +178,7 @@ Partial Public Class FRM_Wall
             ' return a message just once
             If bar > CBX_Rtop.Items.Count - 1 Then
                 sval = "Rebar Designation is not available." + Chr(13) + Chr(10)
-                sval = "Enter Appropriate Rebar Designation."
+                sval = sval + "Enter Appropriate Rebar Designation."
                 Throw New Exception(sval)
             End If
         Catch ex As Exception
