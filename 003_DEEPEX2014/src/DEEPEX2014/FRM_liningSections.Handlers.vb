@@ -41,7 +41,7 @@ Partial Friend Class FRM_liningSections
             End Select
         Catch ex As Exception
         End Try
-        Invalidate()
+        updateGraphics()
     End Sub
 
 End Class
