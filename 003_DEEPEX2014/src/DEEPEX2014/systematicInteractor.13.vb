@@ -20,44 +20,41 @@ Partial Friend Class systematicInteractor
         For i = 0 To n
             If DS.Stages(i).FEM_IsCalculated Then
                 Dim outdisp As String = url + "/OUTdisp" + (i + 1).ToString + ".txt"
-                Dim disp As New System.IO.StreamReader(outdisp)
-                Try
-                ' The soil node lines come first. SoilNodeNum must equal their count, or every
-                ' later structure reads the wrong line.
-                For j = 1 To SoilNodeNum
-                    'skip soil-disp
-                    disp.ReadLine()
-                Next
-                ' Each structure reads its own lines straight from the stream, so the order of
-                ' these loops must match the order in which the file lists them.
-                For j = 0 To walls.Count - 1
-                    walls(j).importDisp(i, DS.Staging(walls(j).WallIndex).Wres.dx, DS.Staging(walls(j).WallIndex).Wres.dz, DS.Staging(walls(j).WallIndex).Wres.RES.EL, disp, DS.ProjectInfo.ConvLD, DS.Staging(0).S(i).FE_resetdisps)
-                Next
-                For j = 0 To gravitywalls.Count - 1
-                    gravitywalls(j).importDisp(i, DS.Staging(gravitywalls(j).wallindex).Wres.dx, DS.Staging(gravitywalls(j).wallindex).Wres.RES.Xp, DS.Staging(gravitywalls(j).wallindex).Wres.RES.EL, disp, DS.ProjectInfo.ConvLD, DS.Staging(0).S(i).FE_resetdisps)
-                Next
-                For j = 0 To tunnels.Count - 1
-                    tunnels(j).importDisp(i, DS.TunnelInstances(j).TunnelResults, disp, DS.ProjectInfo.ConvLD, DS.Staging(0).S(i).FE_resetdisps)
-                Next
-                For j = 0 To heelblocks.Count - 1
-                    ' These arrays are local to each pass, so nothing in this method reads the
-                    ' heelblock values back. The call still moves the stream past the heelblock
-                    ' lines.
-                    Dim dx(0, DS.Nstages) As Double : Dim xpi(0) As Double
-                    Dim EL(0) As Double
-                    heelblocks(j).importDisp(i, dx, xpi, EL, disp, DS.ProjectInfo.ConvLD, DS.Staging(0).S(i).FE_resetdisps)
-                Next
-                For j = 0 To Supports.Count - 1
-                    Supports(j).importDisp(i, DS.Supports(j), disp, DS.ProjectInfo.ConvLD, DS.Staging(0).S(i).FE_resetdisps)
-                Next
-                For j = 0 To SupportElements.Count - 1
-                    SupportElements(j).importDisp(i, DS.SupportElements(j), disp, DS.ProjectInfo.ConvLD, DS.Staging(0).S(i).FE_resetdisps)
-                Next
-                For j = 0 To SoilNails.Count - 1
-                Next
-                Finally
-                    disp.Close()
-                End Try
+                Using disp As New System.IO.StreamReader(outdisp)
+                    ' The soil node lines come first. SoilNodeNum must equal their count, or every
+                    ' later structure reads the wrong line.
+                    For j = 1 To SoilNodeNum
+                        'skip soil-disp
+                        disp.ReadLine()
+                    Next
+                    ' Each structure reads its own lines straight from the stream, so the order of
+                    ' these loops must match the order in which the file lists them.
+                    For j = 0 To walls.Count - 1
+                        walls(j).importDisp(i, DS.Staging(walls(j).WallIndex).Wres.dx, DS.Staging(walls(j).WallIndex).Wres.dz, DS.Staging(walls(j).WallIndex).Wres.RES.EL, disp, DS.ProjectInfo.ConvLD, DS.Staging(0).S(i).FE_resetdisps)
+                    Next
+                    For j = 0 To gravitywalls.Count - 1
+                        gravitywalls(j).importDisp(i, DS.Staging(gravitywalls(j).wallindex).Wres.dx, DS.Staging(gravitywalls(j).wallindex).Wres.RES.Xp, DS.Staging(gravitywalls(j).wallindex).Wres.RES.EL, disp, DS.ProjectInfo.ConvLD, DS.Staging(0).S(i).FE_resetdisps)
+                    Next
+                    For j = 0 To tunnels.Count - 1
+                        tunnels(j).importDisp(i, DS.TunnelInstances(j).TunnelResults, disp, DS.ProjectInfo.ConvLD, DS.Staging(0).S(i).FE_resetdisps)
+                    Next
+                    For j = 0 To heelblocks.Count - 1
+                        ' These arrays are local to each pass, so nothing in this method reads the
+                        ' heelblock values back. The call still moves the stream past the heelblock
+                        ' lines.
+                        Dim dx(0, DS.Nstages) As Double : Dim xpi(0) As Double
+                        Dim EL(0) As Double
+                        heelblocks(j).importDisp(i, dx, xpi, EL, disp, DS.ProjectInfo.ConvLD, DS.Staging(0).S(i).FE_resetdisps)
+                    Next
+                    For j = 0 To Supports.Count - 1
+                        Supports(j).importDisp(i, DS.Supports(j), disp, DS.ProjectInfo.ConvLD, DS.Staging(0).S(i).FE_resetdisps)
+                    Next
+                    For j = 0 To SupportElements.Count - 1
+                        SupportElements(j).importDisp(i, DS.SupportElements(j), disp, DS.ProjectInfo.ConvLD, DS.Staging(0).S(i).FE_resetdisps)
+                    Next
+                    For j = 0 To SoilNails.Count - 1
+                    Next
+                End Using
             End If
         Next
 
@@ -72,57 +69,54 @@ Partial Friend Class systematicInteractor
         For i = 0 To n
             If DS.Stages(i).FEM_IsCalculated Then
                 Dim out As String = url + "/OUTstress" + (i + 1).ToString + ".txt"
-                Dim ReadFile As New System.IO.StreamReader(out)
-                Try
-                ' The soil element lines come first. SoilElements.Count must equal their count, or
-                ' every later structure reads the wrong line.
-                For j = 1 To SoilElements.Count
-                    'skip soil-disp
-                    ReadFile.ReadLine()
-                Next
-                For j = 0 To walls.Count - 1
-                    walls(j).importStress(j, DS, i, DS.Staging(walls(j).WallIndex).Wres, ReadFile)
-                Next
-                For j = 0 To gravitywalls.Count - 1
-                    gravitywalls(j).importStress(j, DS, i, DS.Staging(gravitywalls(j).wallindex).Wres, ReadFile)
-                Next
-                For j = 0 To tunnels.Count - 1
-                    tunnels(j).importStress(i, DS.TunnelInstances(j).TunnelResults, ReadFile)
-                    ' Circular ring results are smoothed right after that tunnel's lines are read;
-                    ' other shapes keep the raw values.
-                    Dim mytunnelSection As TunnelSection = TunnelSection.ReturnBasedOnTag(DS.TunnelInstances(j).SectionTag, Project3D.TunnelSections)
-                    If mytunnelSection.SHAPE_TYPE = TunnelSection.SHAPE_CIRCULAR Then
-                        For k = 0 To DS.TunnelInstances(j).TunnelResults.Count - 1
-                            DS.TunnelInstances(j).TunnelResults(k).SmoothStressRing()
-                        Next
-                    End If
-                Next
+                Using ReadFile As New System.IO.StreamReader(out)
+                    ' The soil element lines come first. SoilElements.Count must equal their count, or
+                    ' every later structure reads the wrong line.
+                    For j = 1 To SoilElements.Count
+                        'skip soil-disp
+                        ReadFile.ReadLine()
+                    Next
+                    For j = 0 To walls.Count - 1
+                        walls(j).importStress(j, DS, i, DS.Staging(walls(j).WallIndex).Wres, ReadFile)
+                    Next
+                    For j = 0 To gravitywalls.Count - 1
+                        gravitywalls(j).importStress(j, DS, i, DS.Staging(gravitywalls(j).wallindex).Wres, ReadFile)
+                    Next
+                    For j = 0 To tunnels.Count - 1
+                        tunnels(j).importStress(i, DS.TunnelInstances(j).TunnelResults, ReadFile)
+                        ' Circular ring results are smoothed right after that tunnel's lines are read;
+                        ' other shapes keep the raw values.
+                        Dim mytunnelSection As TunnelSection = TunnelSection.ReturnBasedOnTag(DS.TunnelInstances(j).SectionTag, Project3D.TunnelSections)
+                        If mytunnelSection.SHAPE_TYPE = TunnelSection.SHAPE_CIRCULAR Then
+                            For k = 0 To DS.TunnelInstances(j).TunnelResults.Count - 1
+                                DS.TunnelInstances(j).TunnelResults(k).SmoothStressRing()
+                            Next
+                        End If
+                    Next
 
-                Dim wa As MOD_WallResults.WallResults
-                For j = 0 To heelblocks.Count - 1
-                    heelblocks(j).importStress(j, DS, i, wa, ReadFile)
-                Next
-                For j = 0 To Supports.Count - 1
-                    Supports(j).import(i, DS.Supports(j), ReadFile)
-                Next
-                For j = 0 To SupportElements.Count - 1
-                    SupportElements(j).import(i, DS.SupportElements(j), ReadFile)
-                Next
-                For j = 0 To concretefacings.Count - 1
-                    concretefacings(j).importStress(i, ReadFile)
-                Next
-                For j = 0 To SoilNails.Count - 1
-                    SoilNails(j).import(i, DS.SoilNails(j), ReadFile)
-                Next
-                For j = 0 To DynamicBoundaries.Count - 1
-                    DynamicBoundaries(j).import(i, ReadFile)
-                Next
-                For j = 0 To soilReinforcements.Count - 1
-                    soilReinforcements(j).import(i, DS.SoilReinforcements(j), ReadFile)
-                Next
-                Finally
-                    ReadFile.Close()
-                End Try
+                    Dim wa As MOD_WallResults.WallResults
+                    For j = 0 To heelblocks.Count - 1
+                        heelblocks(j).importStress(j, DS, i, wa, ReadFile)
+                    Next
+                    For j = 0 To Supports.Count - 1
+                        Supports(j).import(i, DS.Supports(j), ReadFile)
+                    Next
+                    For j = 0 To SupportElements.Count - 1
+                        SupportElements(j).import(i, DS.SupportElements(j), ReadFile)
+                    Next
+                    For j = 0 To concretefacings.Count - 1
+                        concretefacings(j).importStress(i, ReadFile)
+                    Next
+                    For j = 0 To SoilNails.Count - 1
+                        SoilNails(j).import(i, DS.SoilNails(j), ReadFile)
+                    Next
+                    For j = 0 To DynamicBoundaries.Count - 1
+                        DynamicBoundaries(j).import(i, ReadFile)
+                    Next
+                    For j = 0 To soilReinforcements.Count - 1
+                        soilReinforcements(j).import(i, DS.SoilReinforcements(j), ReadFile)
+                    Next
+                End Using
             End If
         Next
 
@@ -135,37 +129,34 @@ Partial Friend Class systematicInteractor
     Public Sub ImportSuperStructureDisplacementsDyna(ByVal url As String, ByRef DSindex As Integer, ByRef stg As Integer, ByRef tindex As Integer, ByRef DS As MOD_DesignSectionClass.DesignSection)
         If DS.Stages(stg).FEM_IsCalculated Then
             Dim outdisp As String = url + "/OUTdisp" + (stg + 1).ToString + "time" + (tindex + 1).ToString + ".txt"
-            Dim disp As New System.IO.StreamReader(outdisp)
-            Try
-            For j = 1 To SoilNodeNum
-                'skip soil-disp
-                disp.ReadLine()
-            Next
-            For j = 0 To walls.Count - 1
-                walls(j).importDisp(stg, DS.Staging(walls(j).WallIndex).Wres.dx, DS.Staging(walls(j).WallIndex).Wres.dz, DS.Staging(walls(j).WallIndex).Wres.RES.EL, disp, DS.ProjectInfo.ConvLD, DS.Staging(0).S(stg).FE_resetdisps)
-            Next
-            For j = 0 To gravitywalls.Count - 1
-                gravitywalls(j).importDisp(stg, DS.Staging(gravitywalls(j).wallindex).Wres.dx, DS.Staging(gravitywalls(j).wallindex).Wres.RES.Xp, DS.Staging(gravitywalls(j).wallindex).Wres.RES.EL, disp, DS.ProjectInfo.ConvLD, DS.Staging(0).S(stg).FE_resetdisps)
-            Next
-            For j = 0 To tunnels.Count - 1
-                tunnels(j).importDisp(stg, DS.TunnelInstances(j).TunnelResults, disp, DS.ProjectInfo.ConvLD, DS.Staging(0).S(stg).FE_resetdisps)
-            Next
-            For j = 0 To heelblocks.Count - 1
-                Dim dx(0, DS.Nstages) As Double : Dim xpi(0) As Double
-                Dim EL(0) As Double
-                heelblocks(j).importDisp(stg, dx, xpi, EL, disp, DS.ProjectInfo.ConvLD, DS.Staging(0).S(stg).FE_resetdisps)
-            Next
-            For j = 0 To Supports.Count - 1
-                Supports(j).importDisp(stg, DS.Supports(j), disp, DS.ProjectInfo.ConvLD, DS.Staging(0).S(stg).FE_resetdisps)
-            Next
-            For j = 0 To SupportElements.Count - 1
-                SupportElements(j).importDisp(stg, DS.SupportElements(j), disp, DS.ProjectInfo.ConvLD, DS.Staging(0).S(stg).FE_resetdisps)
-            Next
-            For j = 0 To SoilNails.Count - 1
-            Next
-            Finally
-                disp.Close()
-            End Try
+            Using disp As New System.IO.StreamReader(outdisp)
+                For j = 1 To SoilNodeNum
+                    'skip soil-disp
+                    disp.ReadLine()
+                Next
+                For j = 0 To walls.Count - 1
+                    walls(j).importDisp(stg, DS.Staging(walls(j).WallIndex).Wres.dx, DS.Staging(walls(j).WallIndex).Wres.dz, DS.Staging(walls(j).WallIndex).Wres.RES.EL, disp, DS.ProjectInfo.ConvLD, DS.Staging(0).S(stg).FE_resetdisps)
+                Next
+                For j = 0 To gravitywalls.Count - 1
+                    gravitywalls(j).importDisp(stg, DS.Staging(gravitywalls(j).wallindex).Wres.dx, DS.Staging(gravitywalls(j).wallindex).Wres.RES.Xp, DS.Staging(gravitywalls(j).wallindex).Wres.RES.EL, disp, DS.ProjectInfo.ConvLD, DS.Staging(0).S(stg).FE_resetdisps)
+                Next
+                For j = 0 To tunnels.Count - 1
+                    tunnels(j).importDisp(stg, DS.TunnelInstances(j).TunnelResults, disp, DS.ProjectInfo.ConvLD, DS.Staging(0).S(stg).FE_resetdisps)
+                Next
+                For j = 0 To heelblocks.Count - 1
+                    Dim dx(0, DS.Nstages) As Double : Dim xpi(0) As Double
+                    Dim EL(0) As Double
+                    heelblocks(j).importDisp(stg, dx, xpi, EL, disp, DS.ProjectInfo.ConvLD, DS.Staging(0).S(stg).FE_resetdisps)
+                Next
+                For j = 0 To Supports.Count - 1
+                    Supports(j).importDisp(stg, DS.Supports(j), disp, DS.ProjectInfo.ConvLD, DS.Staging(0).S(stg).FE_resetdisps)
+                Next
+                For j = 0 To SupportElements.Count - 1
+                    SupportElements(j).importDisp(stg, DS.SupportElements(j), disp, DS.ProjectInfo.ConvLD, DS.Staging(0).S(stg).FE_resetdisps)
+                Next
+                For j = 0 To SoilNails.Count - 1
+                Next
+            End Using
         End If
     End Sub
     ''' <summary>
@@ -175,44 +166,41 @@ Partial Friend Class systematicInteractor
     Public Sub ImportSuperStructureStressDyna(ByVal url As String, ByRef DSindex As Integer, ByRef stg As Integer, ByRef tindex As Integer, ByRef DS As MOD_DesignSectionClass.DesignSection)
         If DS.Stages(stg).FEM_IsCalculated Then
             Dim out As String = url + "/OUTstress" + (stg + 1).ToString + "time" + (tindex + 1).ToString + ".txt"
-            Dim ReadFile As New System.IO.StreamReader(out)
-            Try
-            For j = 1 To SoilElements.Count
-                'skip soil-disp
-                ReadFile.ReadLine()
-            Next
-            For j = 0 To walls.Count - 1
-                walls(j).importStress(j, DS, stg, DS.Staging(walls(j).WallIndex).Wres, ReadFile)
-            Next
-            For j = 0 To gravitywalls.Count - 1
-                gravitywalls(j).importStress(j, DS, stg, DS.Staging(gravitywalls(j).wallindex).Wres, ReadFile)
-            Next
-            For j = 0 To tunnels.Count - 1
-                tunnels(j).importStress(stg, DS.TunnelInstances(j).TunnelResults, ReadFile)
-            Next
+            Using ReadFile As New System.IO.StreamReader(out)
+                For j = 1 To SoilElements.Count
+                    'skip soil-disp
+                    ReadFile.ReadLine()
+                Next
+                For j = 0 To walls.Count - 1
+                    walls(j).importStress(j, DS, stg, DS.Staging(walls(j).WallIndex).Wres, ReadFile)
+                Next
+                For j = 0 To gravitywalls.Count - 1
+                    gravitywalls(j).importStress(j, DS, stg, DS.Staging(gravitywalls(j).wallindex).Wres, ReadFile)
+                Next
+                For j = 0 To tunnels.Count - 1
+                    tunnels(j).importStress(stg, DS.TunnelInstances(j).TunnelResults, ReadFile)
+                Next
 
-            Dim wa As MOD_WallResults.WallResults
-            For j = 0 To heelblocks.Count - 1
-                heelblocks(j).importStress(j, DS, stg, wa, ReadFile)
-            Next
-            For j = 0 To Supports.Count - 1
-                Supports(j).import(stg, DS.Supports(j), ReadFile)
-            Next
-            For j = 0 To SupportElements.Count - 1
-                SupportElements(j).import(stg, DS.SupportElements(j), ReadFile)
-            Next
-            For j = 0 To SoilNails.Count - 1
-                SoilNails(j).import(stg, DS.SoilNails(j), ReadFile)
-            Next
-            For j = 0 To DynamicBoundaries.Count - 1
-                DynamicBoundaries(j).import(stg, ReadFile)
-            Next
-            For j = 0 To soilReinforcements.Count - 1
-                soilReinforcements(j).import(stg, DS.SoilReinforcements(j), ReadFile)
-            Next
-            Finally
-                ReadFile.Close()
-            End Try
+                Dim wa As MOD_WallResults.WallResults
+                For j = 0 To heelblocks.Count - 1
+                    heelblocks(j).importStress(j, DS, stg, wa, ReadFile)
+                Next
+                For j = 0 To Supports.Count - 1
+                    Supports(j).import(stg, DS.Supports(j), ReadFile)
+                Next
+                For j = 0 To SupportElements.Count - 1
+                    SupportElements(j).import(stg, DS.SupportElements(j), ReadFile)
+                Next
+                For j = 0 To SoilNails.Count - 1
+                    SoilNails(j).import(stg, DS.SoilNails(j), ReadFile)
+                Next
+                For j = 0 To DynamicBoundaries.Count - 1
+                    DynamicBoundaries(j).import(stg, ReadFile)
+                Next
+                For j = 0 To soilReinforcements.Count - 1
+                    soilReinforcements(j).import(stg, DS.SoilReinforcements(j), ReadFile)
+                Next
+            End Using
         End If
     End Sub
 
