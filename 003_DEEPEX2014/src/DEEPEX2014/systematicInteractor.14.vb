@@ -317,21 +317,20 @@ Partial Class systematicInteractor
             For i As Integer = 0 To stageIndex ' add all displacements
                 Dim path As String = url + "/OUTdisp" + (i + 1).ToString + ".txt"
                 Using SR As New IO.StreamReader(path)
-                Dim R() As String
-                ' Wall node lines follow the SoilNodeNum soil node lines in each displacement
-                ' file, one line per wall node in wall order. This skip count must match the soil
-                ' node count the file was written with.
-                For j As Integer = 1 To SoilNodeNum
-                    SR.ReadLine()
-                Next
-                For j As Integer = 0 To Walls.Count - 1
-                    For k As Integer = 0 To Walls(j).wallNodes.Count - 1
-                        R = SR.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
-                        reswalls(j).ux(k) += DS.ProjectInfo.ConvLD * CDbl(R(0))
-                        reswalls(j).uy(k) += DS.ProjectInfo.ConvLD * CDbl(R(1))
+                    Dim R() As String
+                    ' Wall node lines follow the SoilNodeNum soil node lines in each displacement
+                    ' file, one line per wall node in wall order. This skip count must match the soil
+                    ' node count the file was written with.
+                    For j As Integer = 1 To SoilNodeNum
+                        SR.ReadLine()
                     Next
-                Next
-                SR.Close()
+                    For j As Integer = 0 To Walls.Count - 1
+                        For k As Integer = 0 To Walls(j).wallNodes.Count - 1
+                            R = SR.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
+                            reswalls(j).ux(k) += DS.ProjectInfo.ConvLD * CDbl(R(0))
+                            reswalls(j).uy(k) += DS.ProjectInfo.ConvLD * CDbl(R(1))
+                        Next
+                    Next
                 End Using
             Next
         End If
@@ -355,27 +354,26 @@ Partial Class systematicInteractor
             For i As Integer = 0 To stageIndex ' add all displacements
                 Dim path As String = url + "/OUTdisp" + (i + 1).ToString + ".txt"
                 Using SR As New IO.StreamReader(path)
-                Dim R() As String
-                For j As Integer = 1 To SoilNodeNum
-                    SR.ReadLine()
-                Next
-                ' Gravity wall lines come after every soil and wall node line, so both blocks are
-                ' skipped by count before reading.
-                For j As Integer = 0 To walls.Count - 1
-                    For k As Integer = 0 To Walls(j).wallNodes.Count - 1
+                    Dim R() As String
+                    For j As Integer = 1 To SoilNodeNum
                         SR.ReadLine()
                     Next
-                Next
-                For j As Integer = 0 To gravitywalls.Count - 1
-                    For k As Integer = 0 To gravitywalls(j).wallNodes.Count - 1
-                        R = SR.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
-                        reswalls(j).ux(k) += DS.ProjectInfo.ConvLD * CDbl(R(0))
-                        reswalls(j).uy(k) += DS.ProjectInfo.ConvLD * CDbl(R(1))
+                    ' Gravity wall lines come after every soil and wall node line, so both blocks are
+                    ' skipped by count before reading.
+                    For j As Integer = 0 To walls.Count - 1
+                        For k As Integer = 0 To Walls(j).wallNodes.Count - 1
+                            SR.ReadLine()
+                        Next
                     Next
-                    ' Called once per stage file, after that stage's increment has been added.
-                    reswalls(j).updateTrianglesDu()
-                Next
-                SR.Close()
+                    For j As Integer = 0 To gravitywalls.Count - 1
+                        For k As Integer = 0 To gravitywalls(j).wallNodes.Count - 1
+                            R = SR.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
+                            reswalls(j).ux(k) += DS.ProjectInfo.ConvLD * CDbl(R(0))
+                            reswalls(j).uy(k) += DS.ProjectInfo.ConvLD * CDbl(R(1))
+                        Next
+                        ' Called once per stage file, after that stage's increment has been added.
+                        reswalls(j).updateTrianglesDu()
+                    Next
                 End Using
             Next
         End If
