@@ -10,38 +10,38 @@ Partial Class systematicInteractor
         ' throws when Split is called on the Nothing that ReadLine returns.
         Dim fileurl As String = url & "/OUTstress" & stg + 1 & ".txt"
         Using oSr As New System.IO.StreamReader(fileurl)
-        Dim line() As String
-        For i = 0 To triList.Count - 1
-            ' The line is read even for inactive triangles, so line i always belongs to triangle
-            ' i.
-            line = oSr.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
-            If triList(i).active Then
-                ' Sixteen fields are needed. Column 0 is not used, columns 1 to 9 hold Sxx, Szz
-                ' and Sxz at the three points, and columns 10 to 15 hold Pexces. A shorter line
-                ' deactivates the triangle, and later imports then skip it.
-                If line.GetUpperBound(0) >= 15 Then
-                    triList(i).Sxx(0) = line(1)
-                    triList(i).Szz(0) = line(2)
-                    triList(i).Sxz(0) = line(3)
-                    triList(i).Sxx(1) = line(4)
-                    triList(i).Szz(1) = line(5)
-                    triList(i).Sxz(1) = line(6)
-                    triList(i).Sxx(2) = line(7)
-                    triList(i).Szz(2) = line(8)
-                    triList(i).Sxz(2) = line(9)
-                    triList(i).Pexces(0) = line(10)
-                    triList(i).Pexces(1) = line(11)
-                    triList(i).Pexces(2) = line(12)
-                    triList(i).Pexces(3) = line(13)
-                    triList(i).Pexces(4) = line(14)
-                    triList(i).Pexces(5) = line(15)
-                    'Trial weighted method
-                    triList(i).extrapolateInNodes()
-                Else
-                    triList(i).active = False
+            Dim line() As String
+            For i = 0 To triList.Count - 1
+                ' The line is read even for inactive triangles, so line i always belongs to triangle
+                ' i.
+                line = oSr.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
+                If triList(i).active Then
+                    ' Sixteen fields are needed. Column 0 is not used, columns 1 to 9 hold Sxx, Szz
+                    ' and Sxz at the three points, and columns 10 to 15 hold Pexces. A shorter line
+                    ' deactivates the triangle, and later imports then skip it.
+                    If line.GetUpperBound(0) >= 15 Then
+                        triList(i).Sxx(0) = line(1)
+                        triList(i).Szz(0) = line(2)
+                        triList(i).Sxz(0) = line(3)
+                        triList(i).Sxx(1) = line(4)
+                        triList(i).Szz(1) = line(5)
+                        triList(i).Sxz(1) = line(6)
+                        triList(i).Sxx(2) = line(7)
+                        triList(i).Szz(2) = line(8)
+                        triList(i).Sxz(2) = line(9)
+                        triList(i).Pexces(0) = line(10)
+                        triList(i).Pexces(1) = line(11)
+                        triList(i).Pexces(2) = line(12)
+                        triList(i).Pexces(3) = line(13)
+                        triList(i).Pexces(4) = line(14)
+                        triList(i).Pexces(5) = line(15)
+                        'Trial weighted method
+                        triList(i).extrapolateInNodes()
+                    Else
+                        triList(i).active = False
+                    End If
                 End If
-            End If
-        Next
+            Next
         End Using
     End Sub
 
@@ -51,33 +51,33 @@ Partial Class systematicInteractor
         ' stg 2 and timeIndex 7 read OUTstress3time7.txt.
         Dim fileurl As String = url & "/OUTstress" & stg + 1 & "time" & timeIndex & ".txt"
         Using oSr As New System.IO.StreamReader(fileurl)
-        Dim line() As String
-        For i = 0 To triList.Count - 1
-            line = oSr.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
-            If triList(i).active Then
-                If line.GetUpperBound(0) >= 15 Then
-                    triList(i).Sxx(0) = line(1)
-                    triList(i).Szz(0) = line(2)
-                    triList(i).Sxz(0) = line(3)
-                    triList(i).Sxx(1) = line(4)
-                    triList(i).Szz(1) = line(5)
-                    triList(i).Sxz(1) = line(6)
-                    triList(i).Sxx(2) = line(7)
-                    triList(i).Szz(2) = line(8)
-                    triList(i).Sxz(2) = line(9)
-                    triList(i).Pexces(0) = line(10)
-                    triList(i).Pexces(1) = line(11)
-                    triList(i).Pexces(2) = line(12)
-                    triList(i).Pexces(3) = line(13)
-                    triList(i).Pexces(4) = line(14)
-                    triList(i).Pexces(5) = line(15)
-                    'Trial weighted method
-                    triList(i).extrapolateInNodes()
-                Else
-                    triList(i).active = False
+            Dim line() As String
+            For i = 0 To triList.Count - 1
+                line = oSr.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
+                If triList(i).active Then
+                    If line.GetUpperBound(0) >= 15 Then
+                        triList(i).Sxx(0) = line(1)
+                        triList(i).Szz(0) = line(2)
+                        triList(i).Sxz(0) = line(3)
+                        triList(i).Sxx(1) = line(4)
+                        triList(i).Szz(1) = line(5)
+                        triList(i).Sxz(1) = line(6)
+                        triList(i).Sxx(2) = line(7)
+                        triList(i).Szz(2) = line(8)
+                        triList(i).Sxz(2) = line(9)
+                        triList(i).Pexces(0) = line(10)
+                        triList(i).Pexces(1) = line(11)
+                        triList(i).Pexces(2) = line(12)
+                        triList(i).Pexces(3) = line(13)
+                        triList(i).Pexces(4) = line(14)
+                        triList(i).Pexces(5) = line(15)
+                        'Trial weighted method
+                        triList(i).extrapolateInNodes()
+                    Else
+                        triList(i).active = False
+                    End If
                 End If
-            End If
-        Next
+            Next
         End Using
     End Sub
 
@@ -90,27 +90,27 @@ Partial Class systematicInteractor
             Return
         End If
         Using oSr As New System.IO.StreamReader(fileurl)
-        Dim line() As String
-        For i = 0 To triList.Count - 1
-            line = oSr.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
-            If triList(i).active Then
-                ' Only exactly seven fields are accepted. A line with more or fewer deactivates
-                ' the triangle.
-                If line.GetUpperBound(0) = 6 Then
-                    triList(i).qx(0) = line(1)
-                    triList(i).qy(0) = line(2)
-                    triList(i).qx(1) = line(3)
-                    triList(i).qy(1) = line(4)
-                    triList(i).qx(2) = line(5)
-                    triList(i).qy(2) = line(6)
+            Dim line() As String
+            For i = 0 To triList.Count - 1
+                line = oSr.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
+                If triList(i).active Then
+                    ' Only exactly seven fields are accepted. A line with more or fewer deactivates
+                    ' the triangle.
+                    If line.GetUpperBound(0) = 6 Then
+                        triList(i).qx(0) = line(1)
+                        triList(i).qy(0) = line(2)
+                        triList(i).qx(1) = line(3)
+                        triList(i).qy(1) = line(4)
+                        triList(i).qx(2) = line(5)
+                        triList(i).qy(2) = line(6)
 
-                    'Trial weighted method
-                    triList(i).extrapolateInNodesDischarge()
-                Else
-                    triList(i).active = False
+                        'Trial weighted method
+                        triList(i).extrapolateInNodesDischarge()
+                    Else
+                        triList(i).active = False
+                    End If
                 End If
-            End If
-        Next
+            Next
         End Using
 
     End Sub
@@ -124,23 +124,23 @@ Partial Class systematicInteractor
             Return
         End If
         Using oSr As New System.IO.StreamReader(fileurl)
-        Dim line() As String
-        For i = 0 To triList.Count - 1
-            line = oSr.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
-            If triList(i).active Then
-                ' Exactly four fields: column 0 is not used, then one value per point.
-                If line.GetUpperBound(0) = 3 Then
-                    triList(i).lodeAngle(0) = line(1)
-                    triList(i).lodeAngle(1) = line(2)
-                    triList(i).lodeAngle(2) = line(3)
+            Dim line() As String
+            For i = 0 To triList.Count - 1
+                line = oSr.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
+                If triList(i).active Then
+                    ' Exactly four fields: column 0 is not used, then one value per point.
+                    If line.GetUpperBound(0) = 3 Then
+                        triList(i).lodeAngle(0) = line(1)
+                        triList(i).lodeAngle(1) = line(2)
+                        triList(i).lodeAngle(2) = line(3)
 
-                    'Trial weighted method
-                    triList(i).extrapolateInNodesLodeAngle()
-                Else
-                    triList(i).active = False
+                        'Trial weighted method
+                        triList(i).extrapolateInNodesLodeAngle()
+                    Else
+                        triList(i).active = False
+                    End If
                 End If
-            End If
-        Next
+            Next
         End Using
 
     End Sub
@@ -153,22 +153,22 @@ Partial Class systematicInteractor
             Return
         End If
         Using oSr As New System.IO.StreamReader(fileurl)
-        Dim line() As String
-        For i = 0 To triList.Count - 1
-            line = oSr.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
-            If triList(i).active Then
-                If line.GetUpperBound(0) = 3 Then
-                    triList(i).failRatio(0) = line(1)
-                    triList(i).failRatio(1) = line(2)
-                    triList(i).failRatio(2) = line(3)
+            Dim line() As String
+            For i = 0 To triList.Count - 1
+                line = oSr.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
+                If triList(i).active Then
+                    If line.GetUpperBound(0) = 3 Then
+                        triList(i).failRatio(0) = line(1)
+                        triList(i).failRatio(1) = line(2)
+                        triList(i).failRatio(2) = line(3)
 
-                    'Trial weighted method
-                    triList(i).extrapolateInNodesFailureratio()
-                Else
-                    triList(i).active = False
+                        'Trial weighted method
+                        triList(i).extrapolateInNodesFailureratio()
+                    Else
+                        triList(i).active = False
+                    End If
                 End If
-            End If
-        Next
+            Next
         End Using
 
     End Sub
@@ -281,22 +281,17 @@ Partial Class systematicInteractor
             Dim Soilresults(SoilNodeNum, 1) As Double
             Dim Nums As Integer
             Dim fileurl As String = url & "/OUTdisp" & rn + 1 & ".txt"
-            Dim oSr As New System.IO.StreamReader(fileurl)
-            Dim line() As String
-            'no need to reset displacements (total values returned)
-            For Nums = 0 To SoilNodeNum - 1
-                Try
+            Using oSr As New System.IO.StreamReader(fileurl)
+                Dim line() As String
+                'no need to reset displacements (total values returned)
+                For Nums = 0 To SoilNodeNum - 1
                     line = oSr.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
                     ' File values are multiplied by ConvLD. A short or unparsable line stops the
                     ' import with an error.
                     Soilresults(Nums + 1, 0) = Ds.ProjectInfo.ConvLD * line(0)
                     Soilresults(Nums + 1, 1) = Ds.ProjectInfo.ConvLD * line(1)
-                Catch ex As Exception
-                    oSr.Close()
-                    Throw
-                End Try
-            Next
-            oSr.Close()
+                Next
+            End Using
 
             'evaluate deformations within elements
             For Nums = 0 To SoilElements.Count - 1
@@ -429,20 +424,15 @@ Partial Class systematicInteractor
             Else
                 fileurl = url & "/OUTdisp" & rn + 1 & "time" & timeindex & ".txt"
             End If
-            Dim oSr As New System.IO.StreamReader(fileurl)
-            Dim line() As String
-            'no need to reset displacements (total values returned)
-            For Nums = 0 To SoilNodeNum - 1
-                Try
+            Using oSr As New System.IO.StreamReader(fileurl)
+                Dim line() As String
+                'no need to reset displacements (total values returned)
+                For Nums = 0 To SoilNodeNum - 1
                     line = oSr.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
                     Soilresults(Nums + 1, 0) = Ds.ProjectInfo.ConvLD * line(0)
                     Soilresults(Nums + 1, 1) = Ds.ProjectInfo.ConvLD * line(1)
-                Catch ex As Exception
-                    oSr.Close()
-                    Throw
-                End Try
-            Next
-            oSr.Close()
+                Next
+            End Using
 
             'evaluate deformations within elements
             For Nums = 0 To SoilElements.Count - 1
@@ -470,11 +460,11 @@ Partial Class systematicInteractor
         ' Unlike the other per-triangle imports, every triangle is updated whether active or not.
         ' A file shorter than triList throws.
         Using oSr As New System.IO.StreamReader(fileurl)
-        Dim line() As String
-        For i = 0 To triList.Count - 1
-            line = oSr.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
-            triList(i).isYielding = line(1)
-        Next
+            Dim line() As String
+            For i = 0 To triList.Count - 1
+                line = oSr.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
+                triList(i).isYielding = line(1)
+            Next
         End Using
     End Sub
 
@@ -484,11 +474,11 @@ Partial Class systematicInteractor
         Dim fileurl As String = url & "/OUTyielding" & stg + 1 & "time" & timeindex & ".txt"
         ' Same rules as importSoilYielding, applied to one time-step file.
         Using oSr As New System.IO.StreamReader(fileurl)
-        Dim line() As String
-        For i = 0 To triList.Count - 1
-            line = oSr.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
-            triList(i).isYielding = line(1)
-        Next
+            Dim line() As String
+            For i = 0 To triList.Count - 1
+                line = oSr.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
+                triList(i).isYielding = line(1)
+            Next
         End Using
     End Sub
 
@@ -497,15 +487,15 @@ Partial Class systematicInteractor
         Dim i As Integer
         Dim fileurl As String = url & "/OUTstate" & stg + 1 & ".txt"
         Using oSr As New System.IO.StreamReader(fileurl)
-        Dim line() As String
-        For i = 0 To triList.Count - 1
-            line = oSr.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
-            ' CInt rounds non-integer text to the nearest integer, with halves going to the even
-            ' value.
-            triList(i).state(0) = CInt(line(1))
-            triList(i).state(1) = CInt(line(2))
-            triList(i).state(2) = CInt(line(3))
-        Next
+            Dim line() As String
+            For i = 0 To triList.Count - 1
+                line = oSr.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
+                ' CInt rounds non-integer text to the nearest integer, with halves going to the even
+                ' value.
+                triList(i).state(0) = CInt(line(1))
+                triList(i).state(1) = CInt(line(2))
+                triList(i).state(2) = CInt(line(3))
+            Next
         End Using
     End Sub
 
