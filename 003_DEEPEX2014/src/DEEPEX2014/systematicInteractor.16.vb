@@ -17,17 +17,14 @@ Partial Friend Class systematicInteractor
 
         Using sr As StreamReader = New StreamReader(stagedata)
 
-        ' One line per triangle, in list order. Column 0 is skipped. A file with fewer lines than
-        ' triangles makes ReadLine return Nothing and Split throw.
-        For i As Integer = 0 To triList.Count - 1
-            Dim values() As String = sr.ReadLine.Split(New String() {" ", vbTab}, System.StringSplitOptions.RemoveEmptyEntries)
-            triList(i).state(0) = CInt(values(1))
-            triList(i).state(1) = CInt(values(2))
-            triList(i).state(2) = CInt(values(3))
-        Next
-
-
-        sr.Close()
+            ' One line per triangle, in list order. Column 0 is skipped. A file with fewer lines than
+            ' triangles makes ReadLine return Nothing and Split throw.
+            For i As Integer = 0 To triList.Count - 1
+                Dim values() As String = sr.ReadLine.Split(New String() {" ", vbTab}, System.StringSplitOptions.RemoveEmptyEntries)
+                triList(i).state(0) = CInt(values(1))
+                triList(i).state(1) = CInt(values(2))
+                triList(i).state(2) = CInt(values(3))
+            Next
         End Using
 
     End Sub
@@ -44,21 +41,20 @@ Partial Friend Class systematicInteractor
                 'imports stage displacements from txt file
                 Dim stagedata As String = url + "/OUTdisp" + (stg + 1).ToString + "time" + (t + 1).ToString + ".txt"
                 Using sr As StreamReader = New StreamReader(stagedata)
-                'reads nodal disp state
-                For n2 As Integer = 1 To SoilNodeNum
-                    ' nodeid is the 1-based line number in the file. If it is outside
-                    ' 1..SoilNodeNum, values(t) is left unchanged.
-                    If (n2 = nodeid) Then
-                        Dim fields() As String = sr.ReadLine.Split(New String() {" ", vbTab}, System.StringSplitOptions.RemoveEmptyEntries)
-                        ' dir selects the column in the node's line.
-                        values(t) = CDbl(fields(dir)) * Project3D.GeneralInfo.ConvLD 'displacementis in model units
+                    'reads nodal disp state
+                    For n2 As Integer = 1 To SoilNodeNum
+                        ' nodeid is the 1-based line number in the file. If it is outside
+                        ' 1..SoilNodeNum, values(t) is left unchanged.
+                        If (n2 = nodeid) Then
+                            Dim fields() As String = sr.ReadLine.Split(New String() {" ", vbTab}, System.StringSplitOptions.RemoveEmptyEntries)
+                            ' dir selects the column in the node's line.
+                            values(t) = CDbl(fields(dir)) * Project3D.GeneralInfo.ConvLD 'displacementis in model units
 
-                        Exit For
-                    Else
-                        sr.ReadLine()
-                    End If
-                Next
-                sr.Close()
+                            Exit For
+                        Else
+                            sr.ReadLine()
+                        End If
+                    Next
                 End Using
             Next
         End If
