@@ -345,8 +345,7 @@ Partial Class systematicInteractor
                 overrideMultiplier = True
                 multiplier = tempUserCodes(Js).S(0).F_DriveEarth
             End If
-            ' Stage data and the driving side both come from the surcharge's own
-            ' wall.
+            ' Stage data and the driving side both come from the surcharge's own wall.
             LoadFactors.Add(MOD_LoadCombinations.LoadFactor_StripSurcharge(Js, sur, indx, DS, DS.Staging(walltoapply).S(Js), tempUserCodes(Js), 0, " ", DS.Staging(walltoapply).S(Js).DR_Side, overrideMultiplier, multiplier))
         Next
 
