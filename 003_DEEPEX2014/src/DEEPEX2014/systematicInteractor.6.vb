@@ -270,7 +270,6 @@ Partial Class systematicInteractor
         Next
         If (i = 0) Then i = 1
 
-        ' I1 is a Double, so a fractional rEur is kept as it is.
         I1 = 1
         If (Mysoils(i).Model = 1 And DS.FE_HardeningSoil_Solution = 0) Then
             I1 = Mysoils(i).rEur
