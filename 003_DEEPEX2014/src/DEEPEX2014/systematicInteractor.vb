@@ -171,8 +171,7 @@ Partial Friend Class systematicInteractor
                 lsoil = 4.1 * Math.Abs(top - bottom) / meshSoil
             End If
         Else
-            ' The user-defined soil mesh size is used as given.
-            lsoil = CDbl(DS.FE_soilmeshDL)
+            lsoil = DS.FE_soilmeshDL
             meshSup = CInt(DS.FE_supportmeshN)
             meshComp = CInt(DS.FE_wallmeshN)
         End If
