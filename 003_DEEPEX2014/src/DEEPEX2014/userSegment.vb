@@ -218,10 +218,8 @@ Public Class userSegment
             ' Ycarc that inarc uses.
             Dim Rarc As Double = Math.Sqrt((xo - xc) ^ 2 + (yo - yc) ^ 2)
 
-            yc = (A * F - C * E) / (A * D - B * C)
-            xc = (E * D - B * F) / (A * D - B * C)
-            ' Collinear points make the determinant zero. Double then
-            ' gives NaN or Infinity, and the arc falls back to the chord midpoint.
+            ' Collinear points make the determinant zero. Double then gives NaN or Infinity, and
+            ' the arc falls back to the chord midpoint.
             If Double.IsNaN(Rarc) Or Double.IsInfinity(Rarc) Then
                 xl.Add((xo + Me.x) / 2)
                 yl.Add((yo + Me.y) / 2)
@@ -522,9 +520,9 @@ Public Class userSegment
 
             Dim segvar1 = SegmentsIntersecting(segskew, segray)
 
-            ' Touching an edge or a vertex counts as inside at once. Proper crossings, code
-            ' 3, are counted for the odd-even rule. A ray through a vertex counts for an edge
-            ' only when the edge's other end lies to the left of the ray.
+            ' A ray through a vertex counts for an edge only when the edge's other end lies to the
+            ' left of the ray. A point touching an edge or a vertex counts as inside at once.
+            ' Proper crossings, code 3, are counted for the odd-even rule.
             If segvar1(0) = 2 AndAlso segvar1.Length = 3 AndAlso segvar1(1) = 2 Then
                 Dim k As Integer = If(segvar1(2) = 2, i, i + 1)
                 If cross2D(New MeshNode(0, xp - xmax, yp - ymax, 0), New MeshNode(0, xpol(k) - xmax, ypol(k) - ymax, 0)) > 0 Then j = j + 1
