@@ -221,12 +221,10 @@ Public Class FRM_NodesVAR
         NDS_VAR.RemoveAt(R)
         If R = N Then
           MyCellY = N - 1
-          Call Array_RemoveItem(iOriginalV, N)
         Else
           MyCellY = R
-          Call Array_RemoveItem(iOriginalV, R)
-
         End If
+        Call Array_RemoveItem(iOriginalV, R)
 
       Catch ex As Exception
 
