@@ -501,7 +501,9 @@ Partial Class systematicFEMmodel3D
             ' Built for a unit pressure, then scaled by each stage's own pressure.
             Dim mySurcharge As FEplaneloadSoil3D = AddSurchargeForTBMpressureAtSlab(Fe3, 1, ActiveState, nodeIDcounter)
             For iST = 0 To nST
-                mySurcharge.qx(iST) *= tbmPressure(iST) : mySurcharge.qy(iST) *= tbmPressure(iST) : mySurcharge.qz(iST) *= tbmPressure(iST)
+                mySurcharge.qx(iST) *= tbmPressure(iST)
+                mySurcharge.qy(iST) *= tbmPressure(iST)
+                mySurcharge.qz(iST) *= tbmPressure(iST)
             Next
             planeLoadsSoil.Add(mySurcharge)
         End If
