@@ -494,29 +494,29 @@ Namespace DEEPEX2014
                     LL.name = "Debris impact load"
                     LL.Type = 15 'this is the new debris impact load
                 End If
-                    Dim ElevLine As Double = 0
-                    Dim WallX As Double = DS.Staging(Windex).MyWall.X
-                    Dim SurfaceX As Double = DS.Staging(Windex).S(MyN).SurfaceR(0).X
-                    Dim WWleftS As Double
-                    Dim WWrightS As Double
-                    DS.Staging(Windex).S(MyN).GetLeftRightWaterElev(WWleftS, WWrightS, WallX)
-                    ' DR_SIDE 0 is grouped with the left side. The left-side load sits at the wall
-                    ' and the right-side load at the first right surface point.
-                    Select Case DR_SIDE
-                        Case -1, 0
-                            ' The load is placed HoverGWTtoApply above the water level on that
-                            ' side. It is rounded, then never above the active wall top.
-                            ElevLine = WWleftS + FL.HoverGWTtoApply
-                            If NEW_LL = True Then LL.X = WallX
-                        Case 1
-                            ElevLine = WWrightS + FL.HoverGWTtoApply
-                            If NEW_LL = True Then LL.X = SurfaceX
-                    End Select
-                    ElevLine = Math.Round(ElevLine, 3)
-                    ElevLine = Math.Min(ElevLine, DS.Staging(Windex).S(MyN).WallTopActive)
-                    ' The elevation Z is set for every stage, whether it creates or reuses the
-                    ' load.
-                    LL.Z(MyN) = ElevLine
+                Dim ElevLine As Double = 0
+                Dim WallX As Double = DS.Staging(Windex).MyWall.X
+                Dim SurfaceX As Double = DS.Staging(Windex).S(MyN).SurfaceR(0).X
+                Dim WWleftS As Double
+                Dim WWrightS As Double
+                DS.Staging(Windex).S(MyN).GetLeftRightWaterElev(WWleftS, WWrightS, WallX)
+                ' DR_SIDE 0 is grouped with the left side. The left-side load sits at the wall
+                ' and the right-side load at the first right surface point.
+                Select Case DR_SIDE
+                    Case -1, 0
+                        ' The load is placed HoverGWTtoApply above the water level on that
+                        ' side. It is rounded, then never above the active wall top.
+                        ElevLine = WWleftS + FL.HoverGWTtoApply
+                        If NEW_LL = True Then LL.X = WallX
+                    Case 1
+                        ElevLine = WWrightS + FL.HoverGWTtoApply
+                        If NEW_LL = True Then LL.X = SurfaceX
+                End Select
+                ElevLine = Math.Round(ElevLine, 3)
+                ElevLine = Math.Min(ElevLine, DS.Staging(Windex).S(MyN).WallTopActive)
+                ' The elevation Z is set for every stage, whether it creates or reuses the
+                ' load.
+                LL.Z(MyN) = ElevLine
                 If NEW_LL = True Then
                     LL.WallIndex = Windex
                     LL.IsOnWall = True
