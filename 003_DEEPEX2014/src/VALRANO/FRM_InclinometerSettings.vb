@@ -300,22 +300,22 @@ SkipSections:
             If MyI.GraphScaleCumulative Is Nothing Then
                 MyI.GraphScaleCumulative = New MOD_Graph.GraphScale(MySite.UnitsDx, False)
             End If
-                MyI.GraphScaleCumulative.Xaxis.IsCustom = CHK_CustomX.Checked
-                MyI.GraphScaleCumulative.Xaxis.TickBig = TXT_MajorUnit.Text
-                MyI.GraphScaleCumulative.Xaxis.TickSmall = TXT_MinorUnit.Text
-                MyI.GraphScaleCumulative.Xaxis.Max = TXT_Xmax.Text
-                MyI.GraphScaleCumulative.Xaxis.Min = TXT_xMin.Text
-                MyI.GraphScaleCumulative.Yaxis.IsCustom = False
+            MyI.GraphScaleCumulative.Xaxis.IsCustom = CHK_CustomX.Checked
+            MyI.GraphScaleCumulative.Xaxis.TickBig = TXT_MajorUnit.Text
+            MyI.GraphScaleCumulative.Xaxis.TickSmall = TXT_MinorUnit.Text
+            MyI.GraphScaleCumulative.Xaxis.Max = TXT_Xmax.Text
+            MyI.GraphScaleCumulative.Xaxis.Min = TXT_xMin.Text
+            MyI.GraphScaleCumulative.Yaxis.IsCustom = False
         Else
             If MyI.GraphScaleCumulative Is Nothing Then
                 MyI.GraphScaleCumulative = New MOD_Graph.GraphScale(MySite.UnitsDx, True)
             End If
-                MyI.GraphScaleCumulative.Xaxis.IsCustom = False
-                ' On a horizontal inclinometer, the boxes labelled for the X axis set the Y axis.
-                MyI.GraphScaleCumulative.Yaxis.TickBig = TXT_MajorUnit.Text
-                MyI.GraphScaleCumulative.Yaxis.TickSmall = TXT_MinorUnit.Text
-                MyI.GraphScaleCumulative.Yaxis.Max = TXT_Xmax.Text
-                MyI.GraphScaleCumulative.Yaxis.Min = TXT_xMin.Text
+            MyI.GraphScaleCumulative.Xaxis.IsCustom = False
+            ' On a horizontal inclinometer, the boxes labelled for the X axis set the Y axis.
+            MyI.GraphScaleCumulative.Yaxis.TickBig = TXT_MajorUnit.Text
+            MyI.GraphScaleCumulative.Yaxis.TickSmall = TXT_MinorUnit.Text
+            MyI.GraphScaleCumulative.Yaxis.Max = TXT_Xmax.Text
+            MyI.GraphScaleCumulative.Yaxis.Min = TXT_xMin.Text
 
         End If
         MyI.DepthType_Difference = CBX_DepthType_Dif.SelectedIndex
