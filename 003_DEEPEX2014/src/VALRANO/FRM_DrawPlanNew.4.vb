@@ -208,45 +208,43 @@ Partial Public Class FRM_DrawPlanNew
                                                     Exit For
                                                 End If
                                             Next
-                                        End If
-                                        If SLAB.getValue <> "" Then
-                                        If SlbIDX < 0 Then
-                                            P3.AddNewSlabSection(MyThick)
-                                            SlbIDX = P3.Slabs.GetUpperBound(0)
-                                            P3.Slabs(SlbIDX).Name = "Deck slab"
-                                        End If
-                                        Dim myMatSlabT As Integer = 0
-                                        Dim valSlabDepth As Double = 8
-                                        Dim valSlabLoad As Double = 0.5
-                                        If P3.GeneralInfo.UnitSystem > 1 Then
-                                            valSlabDepth = 2.5
-                                            valSlabLoad = 15
-                                            valSlabLoad *= DetermineUnitConvertorStress(1, P3.GeneralInfo.UnitSystem)
-                                        End If
-
-
-                                        Dim FSL As FRM_SlabWizard = New FRM_SlabWizard(valSlabDepth, valSlabLoad)
-                                        myMatSlabT = FSL.TYPE
-                                        valSlabDepth = FSL.val
-                                        valSlabLoad = FSL.valQ
-                                        Select Case myMatSlabT
-                                            Case 0
-                                                WizardDeepEX3D.GenerateUnifiedDeckSlab(P3.StageNumber, I0 + 1, I1, P3, SlbIDX, valSlabLoad)
-                                            Case 1
-                                                WizardDeepEX3D.GenerateBlockDeckSlabGeneral(P3.StageNumber, I0 + 1, I1, P3, SlbIDX, valSlabDepth, valSlabLoad)
-                                        End Select
-                                        msg = "Would you like to add lateral bracing for buckling on the newly generated deck beams?"
-                                        If MsgBox(msg, MsgBoxStyle.YesNo, MyProgName & ": Generate buckling bracing?") = MsgBoxResult.Yes Then
-                                            ' SlbIDX is reused here to hold the bracing section
-                                            ' index.
-                                            SlbIDX = 0
-                                            Dim SECSEL As FRM_StrutSelectGen = New FRM_StrutSelectGen(valSlabDepth)
-                                            If SECSEL.GetVals Then
-                                                SlbIDX = SECSEL.SECindex
-                                                Dim ConfigType As Integer = SECSEL.ConfigType
-                                                WizardDeepEX3D.GenerateLateralBracingBetweenStrutRange3D(P3.StageNumber, I0 + 1, I1, P3, SlbIDX, valSlabDepth, ConfigType)
+                                            If SlbIDX < 0 Then
+                                                P3.AddNewSlabSection(MyThick)
+                                                SlbIDX = P3.Slabs.GetUpperBound(0)
+                                                P3.Slabs(SlbIDX).Name = "Deck slab"
                                             End If
-                                        End If
+                                            Dim myMatSlabT As Integer = 0
+                                            Dim valSlabDepth As Double = 8
+                                            Dim valSlabLoad As Double = 0.5
+                                            If P3.GeneralInfo.UnitSystem > 1 Then
+                                                valSlabDepth = 2.5
+                                                valSlabLoad = 15
+                                                valSlabLoad *= DetermineUnitConvertorStress(1, P3.GeneralInfo.UnitSystem)
+                                            End If
+
+
+                                            Dim FSL As FRM_SlabWizard = New FRM_SlabWizard(valSlabDepth, valSlabLoad)
+                                            myMatSlabT = FSL.TYPE
+                                            valSlabDepth = FSL.val
+                                            valSlabLoad = FSL.valQ
+                                            Select Case myMatSlabT
+                                                Case 0
+                                                    WizardDeepEX3D.GenerateUnifiedDeckSlab(P3.StageNumber, I0 + 1, I1, P3, SlbIDX, valSlabLoad)
+                                                Case 1
+                                                    WizardDeepEX3D.GenerateBlockDeckSlabGeneral(P3.StageNumber, I0 + 1, I1, P3, SlbIDX, valSlabDepth, valSlabLoad)
+                                            End Select
+                                            msg = "Would you like to add lateral bracing for buckling on the newly generated deck beams?"
+                                            If MsgBox(msg, MsgBoxStyle.YesNo, MyProgName & ": Generate buckling bracing?") = MsgBoxResult.Yes Then
+                                                ' SlbIDX is reused here to hold the bracing section
+                                                ' index.
+                                                SlbIDX = 0
+                                                Dim SECSEL As FRM_StrutSelectGen = New FRM_StrutSelectGen(valSlabDepth)
+                                                If SECSEL.GetVals Then
+                                                    SlbIDX = SECSEL.SECindex
+                                                    Dim ConfigType As Integer = SECSEL.ConfigType
+                                                    WizardDeepEX3D.GenerateLateralBracingBetweenStrutRange3D(P3.StageNumber, I0 + 1, I1, P3, SlbIDX, valSlabDepth, ConfigType)
+                                                End If
+                                            End If
                                         End If
                                     End If
 
