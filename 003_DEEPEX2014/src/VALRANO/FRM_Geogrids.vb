@@ -77,8 +77,8 @@ Public Class FRM_Geogrids
             If MySS1 Is Nothing OrElse MySS1.Count = 0 Then
             Else
                 ' The panels shown here follow the selected entry, or the first when none is
-                ' selected. Setting Checked raises
-                ' CheckedChanged, which writes Is_Unixial into the currently selected entry.
+                ' selected. Setting Checked raises CheckedChanged, which writes Is_Unixial into the
+                ' currently selected entry.
                 Dim nShow As Integer = Math.Max(LST_Geosynthetics.SelectedIndex, 0)
                 Rbtn_Steel_Grid.Checked = MySS1(nShow).Is_Unixial
                 If MySS1(nShow).Is_Unixial Then
