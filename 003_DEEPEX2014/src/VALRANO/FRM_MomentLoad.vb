@@ -157,8 +157,8 @@ Public Class FRM_MomentLoad
                 ' Writes back the integer value, so "3.5" becomes 4 and "2.5" becomes 2.
                 sender.Text = i
                 imax = CInt(TXT_Pr2.Text)
-                ' The upper bound is the lower of TXT_Pr2 and Nstages. Text in
-                ' TXT_Pr2 that is not numeric throws and is reported as the error.
+                ' The upper bound is the lower of TXT_Pr2 and Nstages. Text in TXT_Pr2 that is not
+                ' numeric throws and is reported as the error.
                 imax = Math.Min(imax, .DesignSections(nSectionCur).Nstages)
                 imin = 0
                 If i < imin Or i > imax Then
