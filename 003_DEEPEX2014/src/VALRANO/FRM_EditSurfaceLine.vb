@@ -592,7 +592,7 @@ Public Class FRM_EditSurfaceLine
                 ' TryParse follows the current culture. A line that fails is reported and skipped,
                 ' and the rest still load.
                 If Double.TryParse(columns(0), xValue) AndAlso Double.TryParse(columns(1), zValue) Then
-                    ' Clear existing rows
+                    ' The first accepted line clears the existing rows.
                     If index = -1 Then DGR_L.Rows.Clear()
                     DGR_L.Rows.Add(New Object() {xValue, zValue})
                     ' index advances only for accepted lines, so PT labels stay consecutive when
