@@ -7,8 +7,7 @@ Partial Public Class FRM_3Dwizard
         Try
             Dim i As Integer = CBX_Per.SelectedIndex
 
-            ' No selection (-1) returns here, so the coordinate boxes keep their
-            ' current values in that case.
+            ' No selection (-1) returns here, so the coordinate boxes keep their current values.
             If i < 0 Then Exit Sub
             Dim p As Perimeter3D = P3.Perimeters3D(i)
             ' Perimeters flagged IsVAR take their first node from NODES_VAR, whose Z holds several
