@@ -101,7 +101,7 @@ Public Class FRM_ImportDXF
             End If
             Xwall2 = TXT_W2_2.Text
             If (TXT_W2_2.Text <= Xmin) Or (TXT_W2_2.Text + WWall >= Xmax) Then
-                Xwall2 = Xmin + (2 * (Xmax - Xmin) / 3)
+                Xwall2 = Xmin + 2 * (Xmax - Xmin) / 3
                 MsgBox(ControlledValue)
             End If
         End If
