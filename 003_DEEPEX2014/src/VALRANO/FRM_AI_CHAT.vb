@@ -561,11 +561,11 @@ Public Class FRM_AI_CHAT
     Dim iconindex As Integer
     Private Sub showpictures()
 
-        ' This also removes the designer templates IconAI and IconUser from their panels. From
-        ' then on they serve only as prototypes whose image, size and anchor are copied.
         DisposeIcons(Panel2)
         DisposeIcons(Panel10)
         Icons.Clear()
+        ' This also removes the designer templates IconAI and IconUser from their panels. From
+        ' then on they serve only as prototypes whose image, size and anchor are copied.
         Panel2.Controls.Clear()
         Panel10.Controls.Clear()
         iconindex = 0
