@@ -514,8 +514,6 @@ Namespace DEEPEX2014
                 End Select
                 ElevLine = Math.Round(ElevLine, 3)
                 ElevLine = Math.Min(ElevLine, DS.Staging(Windex).S(MyN).WallTopActive)
-                ' The elevation Z is set for every stage, whether it creates or reuses the
-                ' load.
                 LL.Z(MyN) = ElevLine
                 If NEW_LL = True Then
                     LL.WallIndex = Windex
