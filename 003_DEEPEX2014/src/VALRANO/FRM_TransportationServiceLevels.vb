@@ -115,12 +115,12 @@ Public Class FRM_TransportationServiceLevels
                 ' Skips the header row (-1) and the new row, which have no list item.
                 If e.RowIndex < 0 OrElse e.RowIndex >= TransportAvailale.Count Then Exit Select
                 Using tmpColor As New ColorDialog
-                tmpColor.Color = TransportAvailale(e.RowIndex).MyColor
+                    tmpColor.Color = TransportAvailale(e.RowIndex).MyColor
 
-                If tmpColor.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-                    ' The colour is stored straight on the clone, not through SavePoints.
-                    TransportAvailale(e.RowIndex).MyColor = tmpColor.Color
-                End If
+                    If tmpColor.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+                        ' The colour is stored straight on the clone, not through SavePoints.
+                        TransportAvailale(e.RowIndex).MyColor = tmpColor.Color
+                    End If
                 End Using
 
         End Select
