@@ -1518,11 +1518,11 @@ Friend Class GenericTunnel
         Dim myy As New List(Of Double)
         Dim URl0 As String = url
         Using sr As New IO.StreamReader(URl0)
-        For j = 1 To soilnodenum
-            myarray = sr.ReadLine.Split({" "c, vbTab}, StringSplitOptions.RemoveEmptyEntries)
-            myx.Add(myarray(0))
-            myy.Add(myarray(1))
-        Next
+            For j = 1 To soilnodenum
+                myarray = sr.ReadLine.Split({" "c, vbTab}, StringSplitOptions.RemoveEmptyEntries)
+                myx.Add(myarray(0))
+                myy.Add(myarray(1))
+            Next
         End Using
         Dim areas(Me.TunnelSection.Areas.Count - 1) As Double
         Dim areX0 As Double
