@@ -1268,7 +1268,6 @@ Friend Class GenericTunnel
             Fxy(j + 1, 0) = Fxy(j + 1, 0) + ex / 2 * nx * s
             Fxy(j + 1, 1) = Fxy(j + 1, 1) + ex / 2 * ny * s
         Next
-        Dim ex_last As Double = Math.Sqrt((Me.liningNodesEX(i).Last.x - Me.liningNodesEX(i)(0).x) ^ 2 + (Me.liningNodesEX(i).Last.y - Me.liningNodesEX(i)(0).y) ^ 2)
         Dim Dx_last As Double = Me.liningNodesEX(i)(0).x - Me.liningNodesEX(i).Last.x
         Dim Dy_last As Double = Me.liningNodesEX(i)(0).y - Me.liningNodesEX(i).Last.y
         Dim nx_last As Double = -1 * Dy_last / Dx_last
