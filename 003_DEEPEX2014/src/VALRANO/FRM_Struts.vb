@@ -521,7 +521,6 @@ Partial Public Class FRM_Struts
             Dim a As Boolean
             Dim ix As Integer = Me.LST_Struts.SelectedIndex
             Dim section As String = CBX_SteelSection.SelectedItem
-            ' The section is loaded into MyST1 after the calculated-state check runs.
             If ModMain.IsCalculated = True Then
                 Dim LMember As Integer = Me.LST_Struts.SelectedIndex
                 Dim original As String = MOD_3D_Project.Project3D.Struts(LMember).BM.Section.ToUpper
@@ -545,6 +544,7 @@ Partial Public Class FRM_Struts
                 End If
             End If
 
+            ' Loaded only after the check, so a refused change leaves MyST1 as it was.
             BeamSectionEnterNew(section)
             If ix >= 0 Then
                 Me.LST_Struts.Items(ix) = MyST1(ix).Name
