@@ -121,8 +121,7 @@ Public Class FRM_SubwayOperationGeneral
             Case 1 'Edit 
                 Dim frm As New FRM_SubwayOperationalProfile(OP.OperationalProfiles(e.RowIndex))
                 If frm.GetVals Then
-                    Dim r As Integer = e.RowIndex
-                    UpdateDGVrow(OP.OperationalProfiles(r), r)
+                    UpdateDGVrow(OP.OperationalProfiles(e.RowIndex), e.RowIndex)
                 End If
 
         End Select
