@@ -433,20 +433,22 @@ Public Class FRM_SupportsManual
 
         Catch ex As Exception
             Try
-                Select Case col
-                    Case 0
-                        DGR(col, row).Value = Project3D.DesignSections(nSectionCur).Supports(row).Z
-                    Case 1
-                        DGR(col, row).Value = CInt(Project3D.DesignSections(nSectionCur).Supports(row).IsActive(nstage))
-                    Case 4
-                        DGR(col, row).Value = Project3D.DesignSections(nSectionCur).Supports(row).Angle
-                    Case 5
-                        DGR(col, row).Value = Project3D.DesignSections(nSectionCur).Supports(row).Lfree
-                    Case 6
-                        DGR(col, row).Value = Project3D.DesignSections(nSectionCur).Supports(row).Lfix
-                    Case 7
-                        DGR(col, row).Value = Project3D.DesignSections(nSectionCur).Supports(row).S
-                End Select
+                With Project3D.DesignSections(nSectionCur).Supports(row)
+                    Select Case col
+                        Case 0
+                            DGR(col, row).Value = .Z
+                        Case 1
+                            DGR(col, row).Value = CInt(.IsActive(nstage))
+                        Case 4
+                            DGR(col, row).Value = .Angle
+                        Case 5
+                            DGR(col, row).Value = .Lfree
+                        Case 6
+                            DGR(col, row).Value = .Lfix
+                        Case 7
+                            DGR(col, row).Value = .S
+                    End Select
+                End With
             Catch ex2 As Exception
             End Try
         End Try
