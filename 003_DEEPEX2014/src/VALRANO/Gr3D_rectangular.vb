@@ -60,8 +60,8 @@ Public Class Gr3D_rectangular
         Dim lcy(0 To 2) As Double
         Dim lcz(0 To 2) As Double
         calcLocalCoordinates(lcx, lcy, lcz, x1, y1, z1, x2, y2, z2)
-        ' Each end gets a cap normal pointing away from the other end. The first
-        ' section has no earlier one to join.
+        ' Each end gets a cap normal pointing away from the other end. The first section has no
+        ' earlier one to join.
         Me.calcSection3D(Bsec, Bx, By, x1, y1, z1, False, lcx, lcy, lcz, phi, dy, dx, wireoffset, color1, vid, iid, wiid, {x1 - x2, y1 - y2, z1 - z2})
         ' This section's sides are joined to the 12 points written just before it.
         Me.calcSection3D(Bsec, Bx, By, x2, y2, z2, True, lcx, lcy, lcz, phi, dy, dx, wireoffset, color2, vid, iid, wiid, {x2 - x1, y2 - y1, z2 - z1})
