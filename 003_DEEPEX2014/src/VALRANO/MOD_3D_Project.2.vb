@@ -437,9 +437,9 @@ Namespace DEEPEX2014
                         If Not SegmentsForDelete.Contains(iSeg) Then SegmentsForDelete.Add(iSeg)
                     End If
                 Next
-                ' Every segment whose start and end share N1 and node kind is removed, not only those just
-                ' changed. Walking backward keeps the unvisited indices stable while segments are
-                ' removed.
+                ' Every segment whose start and end share N1 and node kind is removed, not only
+                ' those just changed. Walking backward keeps the unvisited indices stable while
+                ' segments are removed.
                 iSeg = WP.SEGS.Count - 1
                 While iSeg >= 0
                     If WP.SEGS(iSeg).StartPT.N1 = WP.SEGS(iSeg).EndPT.N1 And WP.SEGS(iSeg).StartPT.IsVAR = WP.SEGS(iSeg).EndPT.IsVAR Then
