@@ -99,8 +99,9 @@ Namespace DEEPEX2014
                 CP.X = 0.5 * (MaxX + MinX)
                 CP.Y = 0.5 * (MaxY + MinY)
                 ' The extents are passed to FindMaxMinXY's (min, max) parameters in (Max, Min)
-                ' order, so MinZ holds the highest elevation found: Z is the top, not the mid-height.
-                CP.Z = MinZ 'just pick up the lowest
+                ' order, so MinZ holds the highest elevation found: Z is the top, not the
+                ' mid-height.
+                CP.Z = MinZ
 
                 ' Moves the point for viewing. With UnitSystem <= 1, Y drops by 100 and Z rises by
                 ' 50; with UnitSystem > 1, Y drops by 30 and Z rises by 15.
