@@ -376,14 +376,6 @@ Namespace DEEPEX2014
 
                                 MyPairs(i).Index1 = -1
                             Next
-                            For i = 0 To MyPairs.Count - 1
-                                If MyPairs(i).Index1 < 0 Then Continue For
-                                For Each iBor As Integer In MyPairs(i).Index1Items
-                                    If Not TagsForDelete.Contains(NODES(iBor).TAG) Then
-                                        TagsForDelete.Add(NODES(iBor).TAG)
-                                    End If
-                                Next
-                            Next
                             If TagsForDelete.Count > 0 Then
                                 'note, this is very important because it takes into account
                                 'all of our dependencies
