@@ -144,8 +144,8 @@ Partial Module MOD_3D_Project
                                 iIndexBad += 1
                                 ReDim Preserve Bad(iIndexBad)
                                 Bad(iIndexBad) = i
-                                ' A start point missing among variable nodes skips the end point
-                                ' check, so this segment is recorded once.
+                                ' A missing start point skips the end point check, so this
+                                ' segment is recorded once.
                                 GoTo 200
                             Catch ex As Exception
 
