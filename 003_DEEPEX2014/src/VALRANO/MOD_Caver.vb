@@ -338,9 +338,9 @@ Module MOD_Caver
                             MyMomentCapacity = Math.Abs(MxNEGtmp)
                         End If
                     End If
-                    ' The copies below and CapOUTpos are multiplied by 1 / MyFS.
-                    ' For example, MyFS = 1.5 turns a capacity of 300 into 200. A MyFS of 0 gives
-                    ' Infinity without an exception.
+                    ' The copies below and CapOUTpos are multiplied by 1 / MyFS. For example,
+                    ' MyFS = 1.5 turns a capacity of 300 into 200. A MyFS of 0 gives Infinity
+                    ' without an exception.
                     If Not MyFS = 1.0R Then
                         tmpcap = 1.0R / MyFS
                         POSBASECapTOP *= tmpcap
@@ -353,11 +353,10 @@ Module MOD_Caver
                     End If
                     Try
                         If MyAxialLoad >= 0.0R Then
-                            ' For a non-negative load the ratio and Pcap use CapOUTpos after
-                            ' the 1 / MyFS factor. A negative load
-                            ' uses POSBASECapBOT, which has been factored. The ratio keeps the
-                            ' load's sign, so a negative result adds nothing to a maximum that
-                            ' starts at zero.
+                            ' A non-negative load is checked against CapOUTpos, a negative one
+                            ' against POSBASECapBOT, both factored. The ratio keeps the load's
+                            ' sign, so a negative result adds nothing to a maximum that starts
+                            ' at zero.
                             STRrat1 = MyAxialLoad / CapOUTpos
                             BC(ilayers).Pcap = CapOUTpos
                         Else
