@@ -96,7 +96,6 @@ Partial Module MOD_ConcreteDetailSection
             'NEW IN V08 FOR PRESTRESSED
             '##########################################################################################################################
             Dim i As Integer
-            On Error GoTo 0
             ' An empty strand list exits before the bar index is read.
             If C.PRS.PrestressStrands.Count = 0 Then Exit Sub
             Dim UB As Integer = C.PRS.PrestressStrands.Count - 1
