@@ -1229,7 +1229,6 @@ Public Class MOD_AI_Chat_Client
         modelString = "gpt-5"
         ' Prepare the request body
         Dim assistantInstructions = If(assistant.instructions, "")
-        Dim MessageToSendescaped As Object = MessageToSend
         Dim requestBody As New Dictionary(Of String, Object) From {
                 {"model", modelString},
                 {
@@ -1255,7 +1254,7 @@ Public Class MOD_AI_Chat_Client
                                 },
                                 New Dictionary(Of String, Object) From {
                                     {"type", "text"},
-                                    {"text", MessageToSendescaped}
+                                    {"text", MessageToSend}
                                 }
                             }}
                         }
