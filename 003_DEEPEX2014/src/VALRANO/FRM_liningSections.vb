@@ -233,7 +233,7 @@ Partial Friend Class FRM_liningSections
         If LST.SelectedIndex > -1 Then
             ' Draws right away. DrawWindow_Paint repeats the drawing whenever the box is
             ' repainted, since drawing done here is not kept.
-            Using g As System.Drawing.Graphics = DrawWindow.CreateGraphics
+            Using g As Graphics = DrawWindow.CreateGraphics
                 liningstemp(LST.SelectedIndex).draw2DSection(DrawWindow, g)
             End Using
             ' The same EI and EA values are shown in both the general boxes and the rib boxes.
