@@ -460,7 +460,8 @@ Partial Public Class FRM_SteelConnectionInstance
     ''' <summary>
     ''' Thickness (column 2) and height (column 3) are shared by all stiffeners. Editing one row
     ''' writes the value into every stiffener and every row. Row i is taken to be Stiffeners(i), so
-    ''' the grid must be filled in list order. Text that is not a number is replaced by the stored value.
+    ''' the grid must be filled in list order. Text that is not a number is replaced by the stored
+    ''' value.
     ''' </summary>
     Private Sub DGV_Stiffeners_CellValidated(sender As Object, e As DataGridViewCellEventArgs) Handles DGV.CellValidated
         Dim i = e.RowIndex
