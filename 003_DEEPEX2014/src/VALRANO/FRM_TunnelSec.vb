@@ -615,8 +615,8 @@ Partial Public Class FRM_TunnelSec
         NewComboboxUpdate()
     End Sub
     ''' <summary>
-    ''' Does nothing without a selected section. Each stored id is clamped to 0..Count-1, e.g. id 5 with 3
-    ''' linings becomes 2. With no linings the ids are left as they are.
+    ''' Does nothing without a selected section or without linings. Each stored id is clamped to
+    ''' 0..Count-1, e.g. id 5 with 3 linings becomes 2.
     ''' </summary>
     Sub NewComboboxUpdate()
 
