@@ -139,8 +139,8 @@ Namespace DEEPEX2014
                             End If
                         Next
                 End Select
-                ' A zero clear distance or damming mode None skips debris damming entirely, so UDRAGW
-                ' stays zero.
+                ' A zero clear distance or damming mode None skips debris damming entirely, so
+                ' UDRAGW stays zero.
                 Dim CLEARDISTANCE As Double = ReturnClearDistance(WSEC(DS.Staging(Windex).MyWall.MyWallIndex))
                 Dim UDRAGW(count) As Double
                 Dim CCx As Double = ModLoad
