@@ -21,7 +21,7 @@ Public Class Mends88FTests
                 Dim ok = CType(FormHandlersTests.M(f, "BTNOk"), Button)
                 GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ok, {EventArgs.Empty})
             End Sub, args)
-        ' the caller's holder is replaced on OK; the typed design life was dropped
+        ' the caller's holder is replaced on OK and keeps the typed design life
         Assert.Equal(75.0, CType(args(0), MOD_SubwayOperationalCost.SubwayOperationalCostHolder).DesignLifeYears)
     End Sub
 
@@ -33,7 +33,7 @@ Public Class Mends88FTests
         Using f As New FRM_SteelGridDatabase(doc, node)
             f.UpdateUnits()
             Dim h2 = f.DGV.Columns(2).HeaderText, h4 = f.DGV.Columns(4).HeaderText
-            ' column 4 showed column 2's header with the unit twice
+            ' column 4 keeps its own header, not column 2's with a second unit
             Assert.False(h4.StartsWith(h2), h4)
         End Using
     End Sub
