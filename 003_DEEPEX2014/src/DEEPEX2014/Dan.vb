@@ -265,6 +265,7 @@ Public Class FEManalysis
         FEMenginer.WaitForExit()
 
         Dim answer As Integer = FEMenginer.ExitCode << 24 >> 24 ' the engine's code, read back as the signed byte a process status is on Linux (its -1 arrives as 255)
+        FEMenginer.Dispose()
         ' Only exit code -1 counts as success. On any other code the method returns False and
         ' leaves Reactions and the elements unchanged.
         If answer = -1 Then

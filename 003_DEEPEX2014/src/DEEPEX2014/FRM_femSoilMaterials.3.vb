@@ -245,6 +245,7 @@ Partial Friend Class FRM_femSoilMaterials
         ' This blocks the UI thread until the engine exits.
         engineProcess.WaitForExit()
         Dim ExitCode As Integer = engineProcess.ExitCode << 24 >> 24 ' the engine's code, read back as the signed byte a process status is on Linux
+        engineProcess.Dispose()
 
         Trixialresults = New FEMtriaxialResults()
         ' The engine writes its results to OUTtriaxial.txt in the model folder.

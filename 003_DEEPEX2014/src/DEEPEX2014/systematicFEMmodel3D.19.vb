@@ -217,6 +217,7 @@ Partial Class systematicFEMmodel3D
         PsiPro.WaitForExit()
         Dim exitcode As Integer
         exitcode = PsiPro.ExitCode << 24 >> 24 ' the engine's code, read back as the signed byte a process status is on Linux (its -1 arrives as 255)
+        PsiPro.Dispose()
 
 
         ' An exit code of -1 marks every stage as calculated. Any other code c marks stages 0 to c

@@ -150,6 +150,7 @@ loopContinue:
         ' Blocks until gmsh exits so the output file is complete before it is read.
         exeProcess.WaitForExit()
         Dim i As Integer = exeProcess.ExitCode
+        exeProcess.Dispose()
         If i <> 0 Then
             Throw New Exception("gmsh exited with code " & i & " while meshing")
         End If

@@ -32,6 +32,7 @@ Class SystematicTunnel2Dspring
         ' after that.
         pr.WaitForExit()
         Dim sflag As Integer = pr.ExitCode << 24 >> 24 ' the engine's code, read back as the signed byte a process status is on Linux (its -1 arrives as 255)
+        pr.Dispose()
 
 
         If sflag = -1 Then
