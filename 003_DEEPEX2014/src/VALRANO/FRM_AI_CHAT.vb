@@ -541,7 +541,6 @@ Public Class FRM_AI_CHAT
     Private Sub DisplayChatHistory()
         ' Display chat history in UI
         txtChat.Clear()
-        Icons.Clear()
         For Each msg In chatHistory
             DisplayMessage(msg)
         Next
@@ -561,8 +560,10 @@ Public Class FRM_AI_CHAT
     Dim iconindex As Integer
     Private Sub showpictures()
 
-        DisposeIcons(Panel2)
-        DisposeIcons(Panel10)
+        For Each icon As PictureBox In Icons
+            MessageTooltip.SetToolTip(icon, Nothing)
+            icon.Dispose()
+        Next
         Icons.Clear()
         ' This also removes the designer templates IconAI and IconUser from their panels. From
         ' then on they serve only as prototypes whose image, size and anchor are copied.
@@ -573,16 +574,6 @@ Public Class FRM_AI_CHAT
             DisplayPictures(msg)
         Next
 
-    End Sub
-
-    Private Sub DisposeIcons(ByVal pnl As Control)
-        For i As Integer = pnl.Controls.Count - 1 To 0 Step -1
-            Dim c As Control = pnl.Controls(i)
-            If c IsNot IconAI AndAlso c IsNot IconUser Then
-                MessageTooltip.SetToolTip(c, Nothing)
-                c.Dispose()
-            End If
-        Next
     End Sub
 
     Private Sub DisplayPictures(ByVal msg As MOD_AI_Chat_Client.GPT_Message)
