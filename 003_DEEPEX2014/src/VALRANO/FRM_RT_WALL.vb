@@ -408,18 +408,11 @@ Partial Public Class FRM_RT_Wall
 
     Private Sub DVG_Piles_UserDeletingRow(sender As Object, e As DataGridViewRowEventArgs) Handles DGV_PILES.UserDeletedRow
 
-        Dim i As Integer
-        Try
-            ' The index of the row being deleted picks the pile to remove, which keeps Piles in
-            ' step with the grid rows. With no current row left the fixed-piles box is hidden.
-            If Me.DGV_PILES.CurrentRow Is Nothing Then Me.CHK_PilesAreFixed.Visible = False
-            i = iPileRowDeleting
-        Catch ex As Exception
-            i = 0
-            Me.CHK_PilesAreFixed.Visible = False
-        End Try
+        ' The index of the row being deleted picks the pile to remove, which keeps Piles in
+        ' step with the grid rows. With no current row left the fixed-piles box is hidden.
+        If Me.DGV_PILES.CurrentRow Is Nothing Then Me.CHK_PilesAreFixed.Visible = False
 
-        Rtemp.Piles.RemoveAt(i)
+        Rtemp.Piles.RemoveAt(iPileRowDeleting)
 
     End Sub
     Private Sub CHK_PilesAreFixed_CheckedChanged(sender As Object, e As EventArgs) Handles CHK_PilesAreFixed.Click
