@@ -106,8 +106,9 @@ finishere:
     End Sub
 
     Private Sub BTN_Ok_Click(sender As Object, e As EventArgs) Handles BTN_Ok.Click
-        ' GetVals stays False on Cancel or close.
-        Me.GetVals = True
+        ' GetVals stays False on Cancel or close, and when no folder is selected or the selected
+        ' one failed to read.
+        Me.GetVals = Not String.IsNullOrEmpty(Me.SelectedFolder)
         Me.Hide()
     End Sub
 
