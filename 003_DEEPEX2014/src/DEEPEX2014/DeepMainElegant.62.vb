@@ -585,8 +585,7 @@ Partial Public Class DeepMainElegant
         End If
 
         S_Open = New FRM_Open()
-        ' No project is loaded when OK is pressed with no folder selected, or with one that failed to read.
-        If (S_Open.GetVals = True) AndAlso Not String.IsNullOrEmpty(S_Open.SelectedFolder) Then
+        If (S_Open.GetVals = True) Then
             Dim projectNumber As String = S_Open.SelectedFolder
             Project3D.LoadSiteMasterProject = True
             ' The project folder is the data path followed by the folder chosen in the open
