@@ -183,8 +183,6 @@ Public Class FRM_Coordinates
                 Project3D.DesignSections(nSectionCur).Stages(Project3D.DesignSections(nSectionCur).StageCur).IsCalculated = False
                 Project3D.DesignSections(nSectionCur).IsCalculated = False
             Else
-                MyP1.X = CDbl(Me.TXT_X.Text)
-                MyP1.Y = CDbl(Me.TXT_Z.Text)
                 GetValues = False
                 Me.Hide()
                 Exit Sub
