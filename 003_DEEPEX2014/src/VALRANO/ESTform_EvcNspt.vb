@@ -54,7 +54,6 @@ Public Class ESTform_EvcNspt
         Try 'inizialization
             Me.EVC = Eload
             Me.Nspt = MyN
-            Me.nPoisson = v
         Catch ex As Exception
             EVC = 0
             Nspt = 0
