@@ -569,7 +569,6 @@ Partial Public Class FRM_Struts
             Sender.Text = section
             e.Handled = True
         ElseIf e.KeyChar = Chr(13) Then
-            Dim i1 As Integer = Me.LST_Struts.SelectedIndex
             CBX_SteelSection.Text = section
             BeamSectionEnterNew(section)
         Else
