@@ -159,18 +159,10 @@ Partial Class FRM_CPT
     Private Sub TXTname_Validated(sender As Object, e As EventArgs) Handles TXT_Name.Validated
         ErrorProvider1.SetError(CType(sender, Control), "")
         Dim TXTNEW As String = sender.text
-        Dim mytext As String = ""
-        Dim n As Integer
         Dim nmax As Integer
         nmax = LST_CPT.SelectedIndex
         Try
-
-            For n = 0 To LST_CPT.Items.Count - 1
-                mytext = CStr(LST_CPT.Items.Item(n))
-                If StrComp(TXTNEW, mytext, CompareMethod.Text) = 0 AndAlso n <> nmax Then
-                    Throw New Exception("This CPT log name already exists. Enter another CPT log name.")
-                End If
-            Next
+            ' TXTname_Validating has already rejected a name held by another log.
             LST_CPT.Items.Item(nmax) = TXTNEW
             LST_CPT.SelectedIndex = nmax
             TXT_Name.Text = TXTNEW
