@@ -161,7 +161,7 @@ Partial Friend Class FRM_SensitivityAnalysis
 
         Dim sel_rows As New List(Of DataGridViewRow)
         For Each sel_cells As DataGridViewCell In DGV.SelectedCells()
-            If (sel_cells.Selected()) AndAlso Not sel_rows.Contains(sel_cells.OwningRow) Then
+            If Not sel_rows.Contains(sel_cells.OwningRow) Then
                 sel_rows.Add(sel_cells.OwningRow)
             End If
         Next
