@@ -430,8 +430,9 @@ Partial Module MOD_MicroTunnelHYDcalculator
                 If sb.E = 0 Then sb.E = P3.Steel(0).E  'If steel modulus was not set set it here
                 If sb.Fy = 0 Then sb.Fy = P3.Steel(0).Ft(0)  'We should get here only once
             Else
-                If u.ConstructionSections.Count > 0 AndAlso TunnelSection.ReturnBasedOnTag(u.ConstructionSections(0).TUNNEL_SECTION_TAG, P3.TunnelSections) IsNot Nothing Then
-                    Dim P3TS As TunnelSection = TunnelSection.ReturnBasedOnTag(u.ConstructionSections(0).TUNNEL_SECTION_TAG, P3.TunnelSections)
+                Dim P3TS As TunnelSection = Nothing
+                If u.ConstructionSections.Count > 0 Then P3TS = TunnelSection.ReturnBasedOnTag(u.ConstructionSections(0).TUNNEL_SECTION_TAG, P3.TunnelSections)
+                If P3TS IsNot Nothing Then
                     Dim R As Double = P3TS.r
                     Dim t As Double = P3TS.ReturnThickness(P3.Linings)
                     Dim nom As String = ConstructPipeDesignation(P3.GeneralInfo, R * 2, t)
