@@ -248,7 +248,6 @@ Partial Module MOD_3D_Project
 
                 If MyWales.Count = 0 Then Exit Sub
 
-                Dim NumbWales As Integer = MyWales.Count
                 ' Index of the last wale before copying, so the tag loop below touches only the
                 ' new copies.
                 Dim baseWalels As Integer = W3.Count - 1
@@ -259,15 +258,13 @@ Partial Module MOD_3D_Project
                     NewSegment.Z = TargetEL
                     ' For example, TargetEL 12.5 with i 0 gives "WL12.5_0".
                     NewSegment.Name = "WL" & TargetEL & "_" & i
-                    If W3(MyWales(i)).StartWalerIndex >= 0 AndAlso MyWales.Contains(W3(MyWales(i)).StartWalerIndex) Then
-                        ' Connected-wale links point to the copy of the linked wale at the new
-                        ' elevation. Negative links and links to wales off this level are left
-                        ' untouched here.
-                        NewSegment.StartWalerIndex = baseWalels + 1 + MyWales.IndexOf(W3(MyWales(i)).StartWalerIndex)
-                    End If
-                    If W3(MyWales(i)).EndWalerIndex >= 0 AndAlso MyWales.Contains(W3(MyWales(i)).EndWalerIndex) Then
-                        NewSegment.EndWalerIndex = baseWalels + 1 + MyWales.IndexOf(W3(MyWales(i)).EndWalerIndex)
-                    End If
+                    ' Connected-wale links point to the copy of the linked wale at the new
+                    ' elevation. Negative links and links to wales off this level are not found in
+                    ' MyWales and are left untouched here.
+                    Dim iLinked As Integer = MyWales.IndexOf(W3(MyWales(i)).StartWalerIndex)
+                    If iLinked >= 0 Then NewSegment.StartWalerIndex = baseWalels + 1 + iLinked
+                    iLinked = MyWales.IndexOf(W3(MyWales(i)).EndWalerIndex)
+                    If iLinked >= 0 Then NewSegment.EndWalerIndex = baseWalels + 1 + iLinked
 
 
                     W3.Add(NewSegment)
