@@ -841,10 +841,9 @@ Public Class geologicalModel3D
             Next
 
 
-            outputer.Close()
-            ' Opens the file with the shell's default program for .txt files.
-            System.Diagnostics.Process.Start(Application.StartupPath & Convert.ToString("/outGEOLOGI.txt"))
         End Using
+        ' Opens the file with the shell's default program for .txt files.
+        System.Diagnostics.Process.Start(Application.StartupPath & Convert.ToString("/outGEOLOGI.txt"))
     End Sub
 
     Public Sub updategraphics()
