@@ -320,9 +320,7 @@ Public Class FEtrack3D
 
             ' Result files are numbered from 1, so stage_no 0 reads OUTdisp1.txt.
             Dim filename As String = FEMsolutionsDirectory & "FEM3D/results/" & "OUTdisp" & CStr(stage_no + 1) & ".txt"
-            Dim reader As System.IO.StreamReader
-            reader = New System.IO.StreamReader(filename)
-            Try
+            Using reader As New System.IO.StreamReader(filename)
                 Dim stringArr() As String
                 ' The engine writes one line per node in id order, ids starting at 1, so a first
                 ' ballast id of 501 skips 500 lines. The ballast ids must be consecutive.
@@ -342,9 +340,7 @@ Public Class FEtrack3D
 
                     End Try
                 Next
-            Finally
-                reader.Close()
-            End Try
+            End Using
         Next
         'get solutions
         SoilResults.getDuMinMax()
