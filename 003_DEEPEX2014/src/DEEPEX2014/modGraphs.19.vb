@@ -300,7 +300,7 @@ Partial Module MODgraphs
         MyBrush.Dispose()
         MySBrush2.Dispose()
         Area1.Dispose()
-        Area2.Dispose()
+        If Area2 IsNot Area1 Then Area2.Dispose()
         Area3.Dispose()
     End Sub
 
@@ -602,7 +602,7 @@ Partial Module MODgraphs
         MyBrush.Dispose()
         MySBrush2.Dispose()
         Area1.Dispose()
-        Area2.Dispose()
+        If Area2 IsNot Area1 Then Area2.Dispose()
         Area3.Dispose()
     End Sub
 
