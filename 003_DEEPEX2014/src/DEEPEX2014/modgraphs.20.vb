@@ -381,7 +381,7 @@ Partial Module MODgraphs
         MySolidBrushWriteValue.Dispose()
         APen.Dispose()
         APath.Dispose()
-        FillPath.Dispose()
+        If FillPath IsNot APath Then FillPath.Dispose()
         MarkPath.Dispose()
     End Sub
 
