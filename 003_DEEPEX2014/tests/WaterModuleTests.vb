@@ -6,7 +6,7 @@ Imports DEEPEX2014
 ''' </summary>
 Public Class WaterModuleTests
 
-    Private Shared Function Grid(ByVal nx As Integer, ByVal ny As Integer) As MODwater.GroundWaterPoint(,)
+    Friend Shared Function Grid(ByVal nx As Integer, ByVal ny As Integer) As MODwater.GroundWaterPoint(,)
         Dim Pw(nx, ny) As MODwater.GroundWaterPoint
         For i = 0 To nx
             For j = 0 To ny
