@@ -8,21 +8,11 @@ Imports DEEPEX2014
 Public Class Mends86DTests
     Private Const BF As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
 
-    Private Shared Function Grid(ByVal nx As Integer, ByVal ny As Integer) As MODwater.GroundWaterPoint(,)
-        Dim Pw(nx, ny) As MODwater.GroundWaterPoint
-        For i = 0 To nx
-            For j = 0 To ny
-                Pw(i, j).X = i : Pw(i, j).Y = -j : Pw(i, j).kx = 1 : Pw(i, j).ky = 1
-            Next
-        Next
-        Return Pw
-    End Function
-
     <Fact>
     Public Sub FarRightHeadsStartAfterAWideInactiveRightWall()
         ' right wall columns 5 to 8, inactive: the ground between the walls (3 to 8) takes the left
         ' excavation level -2, only column 9 the right one, -5
-        Dim Pw = Grid(10, 3)
+        Dim Pw = WaterModuleTests.Grid(10, 3)
         Dim NyA(10) As Integer
         Dim GWT As New MODwater.GroundWaterStageData With {.Z = 0, .Zexc = -2}
         Dim GWTR As New MODwater.GroundWaterStageData With {.Z = 0, .Zexc = -5}
@@ -34,7 +24,7 @@ Public Class Mends86DTests
     Public Sub ConstantHeadFixesTheRightEdgeDownToTheLastRow()
         ' static surface, left level 0 above right level -1, ConstantHead: the whole right edge
         ' below row 0 holds the fixed head -1, its last node too
-        Dim Pw = Grid(3, 3)
+        Dim Pw = WaterModuleTests.Grid(3, 3)
         Dim GWT As New MODwater.GroundWaterStageData With {.Z = 0, .Zexc = -1, .ConstantHead = True}
         Dim MyW As New MOD_WallResults.WallResults
         Dim ST As New MOD_StageClass.Stage
