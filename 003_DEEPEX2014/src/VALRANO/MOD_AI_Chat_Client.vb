@@ -581,6 +581,14 @@ Public Class MOD_AI_Chat_Client
         End If
     End Function
 
+    ''' <summary>
+    ''' The text escaped for use inside a hand-built JSON string: quotes, backslashes, line breaks,
+    ''' tabs and other control characters.
+    ''' </summary>
+    Private Shared Function JsonEscaped(ByVal text As String) As String
+        Return JsonEncodedText.Encode(text, System.Text.Encodings.Web.JavaScriptEncoder.UnsafeRelaxedJsonEscaping).ToString()
+    End Function
+
     Private Sub CreateMessage(ByRef threadId As String, ByRef MessageToSend As GPT_Message, Optional TimesMessageSent As Integer = 0)
 
         Dim messageUrl As String = "https://api.openai.com/v1/threads/" & threadId & "/messages"
@@ -592,7 +600,7 @@ Public Class MOD_AI_Chat_Client
         End If
         ' The content is JSON-escaped, so quotes, backslashes, line breaks, tabs and other control
         ' characters are valid inside the hand-built JSON string.
-        Dim messageContent As String = JsonEncodedText.Encode(MessageToSend.Content, System.Text.Encodings.Web.JavaScriptEncoder.UnsafeRelaxedJsonEscaping).ToString()
+        Dim messageContent As String = JsonEscaped(MessageToSend.Content)
         Dim jsonContent As String = "{ 
             ""role"": """ + MessageToSend.Role + """,
             ""content"": """ + messageContent + " " + UseReseptionistMessage + """
@@ -1061,9 +1069,9 @@ Public Class MOD_AI_Chat_Client
         ' Each saved conversation is one JSON object on one line: the assistant's instructions as
         ' the system message, followed by the thread's messages in order. The text is
         ' JSON-escaped, so each line stays valid JSON.
-        SingleTrainThread += "{" & Chr(34) & "role" & Chr(34) & ":" & Chr(34) & "system" & Chr(34) & ", " & Chr(34) & "content" & Chr(34) & ":" & Chr(34) + JsonEncodedText.Encode(Deep_Assistant.instructions, System.Text.Encodings.Web.JavaScriptEncoder.UnsafeRelaxedJsonEscaping).ToString() & Chr(34) & "}"
+        SingleTrainThread += "{" & Chr(34) & "role" & Chr(34) & ":" & Chr(34) & "system" & Chr(34) & ", " & Chr(34) & "content" & Chr(34) & ":" & Chr(34) + JsonEscaped(Deep_Assistant.instructions) & Chr(34) & "}"
         For i As Integer = 0 To content.Count - 1
-            SingleTrainThread = SingleTrainThread & "," & "{" & Chr(34) & "role" & Chr(34) & ":" & Chr(34) & Roles(i) & Chr(34) & ", " & Chr(34) & "content" & Chr(34) & ":" & Chr(34) & JsonEncodedText.Encode(content(i), System.Text.Encodings.Web.JavaScriptEncoder.UnsafeRelaxedJsonEscaping).ToString() & Chr(34) & "}"
+            SingleTrainThread = SingleTrainThread & "," & "{" & Chr(34) & "role" & Chr(34) & ":" & Chr(34) & Roles(i) & Chr(34) & ", " & Chr(34) & "content" & Chr(34) & ":" & Chr(34) & JsonEscaped(content(i)) & Chr(34) & "}"
         Next
         SingleTrainThread = SingleTrainThread & "]}"
         If resp <> "" Then
