@@ -45,7 +45,6 @@ Partial Module MOD_Buildings
             Dim i, j, k, l As Integer
             Dim MyPen As New Pen(System.Drawing.Color.Black)
             MyPen.Width = 1
-            Dim MyFont As Font = New Font("Arial", 8, FontStyle.Regular)
             Dim MyBrush As New SolidBrush(Color.LightGray)
             '
             i = CInt(Xo + (Math.Min(X(0), X(1)) - MyG.Xmin) * SCLx)
@@ -65,7 +64,6 @@ Partial Module MOD_Buildings
             g.FillRectangle(MyBrush, i, j, k, l)
             g.DrawRectangle(MyPen, i, j, k, l)
             MyPen.Dispose()
-            MyFont.Dispose()
             MyBrush.Dispose()
         End Sub
 
