@@ -267,9 +267,6 @@ Partial Module MOD_SlopeStabl
             Dim i As Integer
             Dim IMAX As Integer = s.Slices.GetUpperBound(0)
             Dim MyX As Integer, MyX2 As Integer, MyY As Integer, MyY2 As Integer
-            Dim Myfont As New Font("Arial", 8, FontStyle.Regular)
-            Dim MyBrush As New SolidBrush(Color.Black)
-            Dim MyBrushup As New SolidBrush(Color.Black)
             Dim ax As Double = MyG.ScaleX
             Dim ay As Double = MyG.ScaleY
 
@@ -304,7 +301,6 @@ Partial Module MOD_SlopeStabl
                 g.DrawLine(MyPEN, MyX, MyY, MyX, MyY2)
 
             End If
-            Myfont.Dispose() : MyBrush.Dispose() : MyBrushup.Dispose()
             'Joint Line
             Try
                 If s.SoilNailMassLine Is Nothing Then
