@@ -398,13 +398,11 @@ Partial Module MODgraphs
         MyPen.Width = Math.Max(MyPen.Width, 1)
 
         Dim MyX1, MyX2, MyY1, MyY2, Xc As Integer
-        Dim MySolidBrushFill As New System.Drawing.SolidBrush(Drawing.Color.Black)
         Dim MySolidBrushWriteValue As New System.Drawing.SolidBrush(Drawing.Color.Black)
 
         Dim ScaleX As Double = MyG.ScaleX
         Dim ScaleY As Double = MyG.ScaleY
 
-        Dim APen As New Pen(MyDS.ForeColor)
         Dim MyString As String
 
         If MyG.ReverseY = True Then
@@ -456,9 +454,7 @@ Partial Module MODgraphs
             End Try
         End If
 
-        MySolidBrushFill.Dispose()
         MySolidBrushWriteValue.Dispose()
-        APen.Dispose()
     End Sub
 
 
