@@ -16,7 +16,6 @@ Partial Module MODgraphs
         Dim MyPen As Pen
         MyPen = MyDS.MyPen
         Dim X1, X2, Y1, Y2, YP, XP1, XP2 As Integer
-        Dim MyBrush As New SolidBrush(Color.Black)
         Dim MySBrush2 As New SolidBrush(Color.Black)
         Dim Y, ScaleX, ScaleY As Double
         ScaleX = MyG.ScaleX
@@ -31,7 +30,6 @@ Partial Module MODgraphs
 
         Dim Area1 As New GraphicsPath
         Dim Area2 As New GraphicsPath
-        Dim Area3 As New GraphicsPath
 
 
         ' Only the reversed-Y layout is drawn; with ReverseY False nothing appears.
@@ -297,11 +295,9 @@ Partial Module MODgraphs
         End If
 
         MyPenSeries.Dispose()
-        MyBrush.Dispose()
         MySBrush2.Dispose()
         Area1.Dispose()
         If Area2 IsNot Area1 Then Area2.Dispose()
-        Area3.Dispose()
     End Sub
 
     ''' <summary>
@@ -314,7 +310,6 @@ Partial Module MODgraphs
         Dim MyPen As Pen
         MyPen = MyDS.MyPen
         Dim X1, X2, Y1, Y2, YP, XP1 As Integer
-        Dim MyBrush As New SolidBrush(Color.Black)
         Dim MySBrush2 As New SolidBrush(Color.Black)
         Dim Y, ScaleX, ScaleY As Double
         ScaleX = MyG.ScaleX
@@ -599,7 +594,6 @@ Partial Module MODgraphs
             End Try
         End If
         MyPenSeries.Dispose()
-        MyBrush.Dispose()
         MySBrush2.Dispose()
         Area1.Dispose()
         If Area2 IsNot Area1 Then Area2.Dispose()
