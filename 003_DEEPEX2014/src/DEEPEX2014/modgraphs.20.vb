@@ -15,7 +15,6 @@ Partial Module MODgraphs
 
         MyPen = MyDS.MyPen
         Dim MyX1, MyX2, MyY1, MyY2, Xc As Integer
-        Dim MySolidBrushFill As New System.Drawing.SolidBrush(Drawing.Color.Black)
         Dim MySolidBrushWriteValue As New System.Drawing.SolidBrush(Drawing.Color.Black)
         Dim MyFontSize As Double
 
@@ -29,8 +28,6 @@ Partial Module MODgraphs
         APen.Width = 1
         Dim APath As New GraphicsPath
         Dim FillPath As New GraphicsPath
-
-        Dim MarkPath As New GraphicsPath
 
         Dim TempIndexMaxX, TempIndexMinX As Integer
         TempIndexMaxX = -1
@@ -377,12 +374,10 @@ Partial Module MODgraphs
             End Try
         End If
 
-        MySolidBrushFill.Dispose()
         MySolidBrushWriteValue.Dispose()
         APen.Dispose()
         APath.Dispose()
         If FillPath IsNot APath Then FillPath.Dispose()
-        MarkPath.Dispose()
     End Sub
 
     ''' <summary>
