@@ -675,14 +675,12 @@ Friend Class reinforcedConcreteLining
 
     End Sub
     Public Overrides Sub draw2DSectionRib(ByRef illustration As PictureBox, ByRef graphics As Graphics)
-        Dim bg As Pen = New Pen(Brushes.Black, 0.1F)
         Me.sectionGraphics.define(illustration, illustration.BackColor, False, 0)
         Me.sectionGraphics.clearBackGround()
         ' The scale fits the rib depth into 80% of the smaller side of the box.
         Dim Scale As Double = Math.Min(0.8 * illustration.Width / rib.BM.D, 0.8 * illustration.Height / rib.BM.D)
         Me.sectionGraphics.drawSteelBeam(rib, System.Drawing.Brushes.Red, System.Drawing.Pens.Black, Scale, Scale, 0, 0)
         Me.sectionGraphics.RenderInPicture(graphics)
-        bg.Dispose()
     End Sub
     Function getSprayinNodes()
         ' The sprayed face is a cubic in t, the distance from the midpoint between two supports: x
