@@ -23,7 +23,6 @@ Partial Module MOD_SlopeStabl
             Dim IMAX As Integer = S.Slices.GetUpperBound(0)
             Dim MyX As Integer, MyX2 As Integer, MyY As Integer, MyY2 As Integer, MyYM As Integer, MyY4 As Integer, My21 As Integer, MyYB As Integer, MyXM As Integer, MyYMP As Integer, MyYeiL As Integer, MyYeiR As Integer
             Dim MyFONT As New Font("Arial", 7, FontStyle.Regular)
-            Dim MyBrushRED As New SolidBrush(Color.Black)
             Dim MyBrushORANGE As New SolidBrush(Color.Black)
 
             Dim ax As Double = MyG.ScaleX
@@ -247,7 +246,7 @@ Partial Module MOD_SlopeStabl
 
 9999:           Next i
             End If
-            MyFONT.Dispose() : MyBrushRED.Dispose() : MyBrushORANGE.Dispose()
+            MyFONT.Dispose() : MyBrushORANGE.Dispose()
         End Sub
 
         Sub Draw_SlipSurface(ByRef g As Graphics, ByRef s As SlidingSurface,
