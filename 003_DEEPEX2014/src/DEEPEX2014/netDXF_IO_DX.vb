@@ -136,6 +136,8 @@ Partial Friend Class netDXF_IO_DX
                 plotSettings.PaperSizeName = "DEEPX_Custom"
 
                 Dim counter As Integer = 0
+                ' The "sheet x of y" total counts only the exportable viewports.
+                Dim sheetCount As Integer = Enumerable.Count(pr.viewports, Function(kv) kv.Value.exportableAsLayout)
                 For Each vp As KeyValuePair(Of String, sViewport) In pr.viewports
                     Dim cv As sViewport = vp.Value
                     Dim cVPname As String = vp.Key
@@ -211,8 +213,7 @@ Partial Friend Class netDXF_IO_DX
                     '4 Adding label for "sheet x of y"
                     If modelTemplateSettings.labelPageCounterUse Then
                         Dim labelPos As New Vector2(modelTemplateSettings.labelPageCounterPosX, modelTemplateSettings.labelPageCounterPosY)
-                        ' The total counts only the exportable viewports.
-                        Dim labelText As String = String.Format("Sheet {0:0} of {1:0}", counter, Enumerable.Count(pr.viewports, Function(kv) kv.Value.exportableAsLayout))
+                        Dim labelText As String = String.Format("Sheet {0:0} of {1:0}", counter, sheetCount)
                         Dim labelCounter As New netDxf.Entities.Text(labelText, labelPos, modelTemplateSettings.labelPageCounterFontSize / dwgPaperMarginR)
                         dxfDoc.AddEntity(labelCounter)
                     End If
