@@ -24,7 +24,7 @@ Partial Public Class systematicFEMmodel3D
 
     'v2.5.0 5 november 2017
 
-    Public Function AddSurchargeForTBMpressureAtSlab(ByRef Fe3 As FEslab3D, ByRef press As Double, ByRef IsActive As Boolean(), ByRef nodeIDcounter As Integer) As FEplaneloadSoil3D
+    Public Function AddSurchargeForTBMpressureAtSlab(ByRef Fe3 As FEslab3D, ByRef press As Double(), ByRef IsActive As Boolean(), ByRef nodeIDcounter As Integer) As FEplaneloadSoil3D
 
         'we assume that the tagent vector given is the direction of virgule of the template NOT A GENERAL SLOPED LINE!!!
 
@@ -33,8 +33,7 @@ Partial Public Class systematicFEMmodel3D
         Dim tagTBMp = "TBMP_" & Fe3.tag
 
         ' This is the upper bound, so each load array holds one entry per stage, indices 0 to
-        ' N_STAGES. The pressure is the same at every stage and points along the normal of dir1
-        ' and dir2.
+        ' N_STAGES. Stage i takes the pressure press(i), along the normal of dir1 and dir2.
         Dim N_STAGES = IsActive.GetUpperBound(0)
 
         Dim qx = New Double(N_STAGES) {}
@@ -44,9 +43,9 @@ Partial Public Class systematicFEMmodel3D
         Dim qz = New Double(N_STAGES) {}
 
         For i = 0 To N_STAGES
-            qx(i) = press * nv(0)
-            qy(i) = press * nv(1)
-            qz(i) = press * nv(2)
+            qx(i) = press(i) * nv(0)
+            qy(i) = press(i) * nv(1)
+            qz(i) = press(i) * nv(2)
         Next i
 
         Dim MyFEnodes_POLYGONperimeter = New List(Of FEnode3D)()

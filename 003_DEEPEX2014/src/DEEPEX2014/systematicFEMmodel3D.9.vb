@@ -498,13 +498,7 @@ Partial Class systematicFEMmodel3D
                 myNODES.Add(New FEnode3D(nodeIDcounter, Fe3.xp(i), Fe3.yp(i), Fe3.zp(i), 0))
             Next
 
-            ' Built for a unit pressure, then scaled by each stage's own pressure.
-            Dim mySurcharge As FEplaneloadSoil3D = AddSurchargeForTBMpressureAtSlab(Fe3, 1, ActiveState, nodeIDcounter)
-            For iST = 0 To nST
-                mySurcharge.qx(iST) *= tbmPressure(iST)
-                mySurcharge.qy(iST) *= tbmPressure(iST)
-                mySurcharge.qz(iST) *= tbmPressure(iST)
-            Next
+            Dim mySurcharge As FEplaneloadSoil3D = AddSurchargeForTBMpressureAtSlab(Fe3, tbmPressure, ActiveState, nodeIDcounter)
             planeLoadsSoil.Add(mySurcharge)
         End If
 
