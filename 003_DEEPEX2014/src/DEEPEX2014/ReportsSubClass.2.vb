@@ -25,9 +25,9 @@ Partial Module Reports
 				' 100-character name becomes 67 characters (5 + 2 + 60).
 				If fName.Length > 67 Then fName = MyProjectFilename.Substring(0, 5) & ".." & MyProjectFilename.Substring(fName.Length - 60)
 				Dim myDS As MOD_DesignSectionClass.DesignSection = Project3D.DesignSections(dsIndex)
-				' Each capture gets a bitmap of this size of its own, because the report keeps every
+				' Each capture gets a 620 x 725 bitmap of its own, because the report keeps every
 				' image it is handed.
-				Dim pg As New Bitmap(620, 725)
+				Dim pg As Bitmap
 				Dim i As Integer, j As Integer, sb As String
 				Dim numGraphs As Integer
 				' titolo del paragrafo
@@ -130,6 +130,7 @@ Partial Module Reports
 								b.SuspendLayout()
 								b.graph.checkBox1.Checked = True
 								b.ResumeLayout()
+								pg = New Bitmap(620, 725)
 								b.graph.Width = 620
 								b.graph.Height = pg.Height
 								b.graph.GraphControl.Width = b.graph.Width
@@ -142,7 +143,6 @@ Partial Module Reports
 								b.graph.GraphControl.Invalidate()
 								b.graph.GraphControl.Refresh()
 								b.graph.GraphControl.Update()
-								pg = New Bitmap(620, 725)
 								b.graph.GraphControl.DrawToBitmap(pg, New Rectangle(0, 0, b.graph.GraphControl.Width, b.graph.GraphControl.Height))
 								' aggiunge la cornice d'invidivuazione all'imagine
 								Dim gr As Graphics = Graphics.FromImage(pg)
@@ -216,6 +216,7 @@ Partial Module Reports
 										End If
 										' crea le immagini
 										b.graph.checkBox1.Checked = True
+										pg = New Bitmap(620, 725)
 										b.graph.Width = 620
 										b.graph.Height = pg.Height
 										b.graph.GraphControl.Width = b.graph.Width
@@ -225,7 +226,6 @@ Partial Module Reports
 										b.graph.GraphControl.Invalidate()
 										b.graph.GraphControl.Refresh()
 										b.graph.GraphControl.Update()
-										pg = New Bitmap(620, 725)
 										b.graph.GraphControl.DrawToBitmap(pg, New Rectangle(0, 0, b.graph.GraphControl.Width, b.graph.GraphControl.Height))
 										' aggiunge la cornice d'invidivuazione all'imagine
 										gr = Graphics.FromImage(pg)
