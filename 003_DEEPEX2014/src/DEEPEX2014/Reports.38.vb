@@ -222,11 +222,8 @@ Partial Module Reports
                         Dim xFull As Drawing.Image = myGraph.GraphControl.GetImage
                         ' Each captured graph is scaled to 70 percent before it is placed in its
                         ' slot.
-                        ZoomImage(0.7, xFull, x, 0, 0)
+                        ZoomImage(0.7, xFull, g, i * dwidth, 0)
                         xFull.Dispose()
-
-                        g.DrawImage(x, i * dwidth, 0)
-                        x.Dispose()
                     End If
                 Next
                 g.Dispose()
