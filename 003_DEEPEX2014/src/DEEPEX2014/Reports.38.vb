@@ -282,15 +282,11 @@ Partial Module Reports
             ' min(1.0, 0.5) = 0.5; with a plan Scale of 2, MyScale is 1 and rescale is 0.5.
             Dim MyScale As Double = MyS.MySitePlan.Scale * Math.Min(H / MyS.MySitePlan.ImageTemp.Height, W / MyS.MySitePlan.ImageTemp.Width)
             Dim rescale As Double = MyScale / MyS.MySitePlan.Scale
-            Dim MyImage As Drawing.Image
 
-            ZoomImage(rescale, MyS.MySitePlan.ImageTemp, MyImage, 0, 0)
-
-            g.DrawImage(MyImage, 0, 0)
+            ZoomImage(rescale, MyS.MySitePlan.ImageTemp, g, 0, 0)
 
             MyS.MySitePlan.DrawMyPlanImage(g, MyS, MyScale, False, 0, 0, False, True, True, False, Nothing, MyS.myPrefs)
             g.Dispose()
-            MyImage.Dispose()
             Return bMap
 
         End Function
