@@ -117,6 +117,8 @@ Partial Public Class Tunnel_Wizard
         Dim h0 As Double = H + Hb + Hi
         Dim hrb As Double = TXT_SEM_rockboltDepth.Text
         Dim skinradius As Double = getRfrom3points(-Wb / 2, 0, 0, H, Wb / 2, 0)
+        ' One pen draws every bolt.
+        Dim rbPen As New Pen(Brushes.Black, 0.3)
         ' The bolted depth ends within the crown, so bolts go on the crown arc only.
         If hrb <= H Then
             Dim rr1 As Double = getxFromY(h0 / 2 - hrb, skinradius, 0, h0 / 2 - skinradius)
@@ -139,9 +141,7 @@ Partial Public Class Tunnel_Wizard
                 ' centre sits at h0/2 - skinradius.
                 Yn1 = Yn1 + h0 / 2 - skinradius
                 Yn2 = Yn2 + h0 / 2 - skinradius
-                Using rbPen As New Pen(Brushes.Black, 0.3)
-                    graphicssketch.drawline(rbPen, xN1, xN2, Yn1, Yn2, scale, scale)
-                End Using
+                graphicssketch.drawline(rbPen, xN1, xN2, Yn1, Yn2, scale, scale)
             Next
         Else
             'For normal invert
@@ -170,12 +170,10 @@ Partial Public Class Tunnel_Wizard
                     ' right wall; negating x mirrors it to the left wall.
                     Dim x1 As Double = x + dyrb
                     Dim y1 As Double = y - dxrb
-                    Using rbPen As New Pen(Brushes.Black, 0.3)
-                        graphicssketch.drawline(rbPen, x, x1, y, y1, scale, scale)
-                        x = -x
-                        x1 = -x1
-                        graphicssketch.drawline(rbPen, x, x1, y, y1, scale, scale)
-                    End Using
+                    graphicssketch.drawline(rbPen, x, x1, y, y1, scale, scale)
+                    x = -x
+                    x1 = -x1
+                    graphicssketch.drawline(rbPen, x, x1, y, y1, scale, scale)
                 Next i
                 ' Carries the unused part of the last wall gap onto the crown so spacing stays DL1
                 ' across the joint, e.g. bolted wall length 1 and DL1=2 give DL21=1, so the first
@@ -195,14 +193,13 @@ Partial Public Class Tunnel_Wizard
                 getPointAtPhi(xm, ym, skinradius + Lrb, thtb1 + i * DL1 / skinradius)
                 y1 = y1 + h0 / 2 - skinradius
                 ym = ym + h0 / 2 - skinradius
-                Using rbPen As New Pen(Brushes.Black, 0.3)
-                    graphicssketch.drawline(rbPen, xx, xm, y1, ym, scale, scale)
-                    xx = -xx
-                    xm = -xm
-                    graphicssketch.drawline(rbPen, xx, xm, y1, ym, scale, scale)
-                End Using
+                graphicssketch.drawline(rbPen, xx, xm, y1, ym, scale, scale)
+                xx = -xx
+                xm = -xm
+                graphicssketch.drawline(rbPen, xx, xm, y1, ym, scale, scale)
             Next i
         End If
+        rbPen.Dispose()
     End Sub
 
 End Class
