@@ -323,20 +323,14 @@ Partial Public Class Tunnel_Wizard
         Dim scale As Double = SEM_getScale(pb)
         PCB_SEM_section = pb
         pb = PCB_SEM_section
-        Dim gSection As Graphics = PCB_SEM_section.CreateGraphics
-        Try
+        Using gSection As Graphics = PCB_SEM_section.CreateGraphics
             drawSEMSection(pb, gSection, scale)
-        Finally
-            gSection.Dispose()
-        End Try
+        End Using
         PCB_SEM_section = pb
         pb = PCB_SEM_side
-        Dim gSide As Graphics = PCB_SEM_side.CreateGraphics
-        Try
+        Using gSide As Graphics = PCB_SEM_side.CreateGraphics
             drawSEMSide(pb, gSide, scale)
-        Finally
-            gSide.Dispose()
-        End Try
+        End Using
         PCB_SEM_side = pb
     End Sub
 
