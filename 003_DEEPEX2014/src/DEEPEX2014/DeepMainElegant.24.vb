@@ -129,6 +129,7 @@ Partial Public Class DeepMainElegant
             MyUnd = DeepCommandCenters.ListOfCheckedItemsFromCheckListBox(CHK_UseWall)
 
 
+            MyBackUp.BackUpProject(Project3D, 1, DesignSection.ListOfLinkedDS(Project3D.DesignSections, MyChk))
             ' MyVALB takes the place of the fixed True used by the mode commands. The caller's
             ' value is what gets applied, so one method turns the option on or off.
             DeepCommandCenters.ApplyUpdateCommandWithAsk(Project3D, MyChk, MySG, MyContext, MyVALB, 0, True, MyUnd, 0, 0, MyUndoTextSS, MyUndoTextAction, True, False)
@@ -274,7 +275,7 @@ Partial Public Class DeepMainElegant
             MyChk = GetMyDSParent(Project3D.DesignSections, MyChk)
             nstage = Project3D.DesignSections(nDesignSection).StageCur
             Dim nth As Integer = 0
-            Dim MyChecked As Boolean = Me.TOG_ToeFS_passive.Pressed
+            Dim MyChecked As Boolean = Me.TOG_TOE_FS_UseTipResistance.Pressed
             If Project3D.DesignSections(MyChk).GetNumberOfWalls > 0 Then
                 For i = 0 To Project3D.DesignSections(MyChk).GetNumberOfWalls
                     If CHK_UseWall.GetItemCheckState(i) = CheckState.Checked Then
