@@ -181,7 +181,7 @@ Module MainWindowRun
         Console.WriteLine("WALLDELTA labels={0} wall2={1} drive={2} abc={3}:{4}", String.Join(",", Item("PAN_WALL_DELTA_DRIVE1").Controls.OfType(Of Label)().Where(Function(L) L.Visible).Select(Function(L) L.Text)),
                           Item("RTXT_Wall2_Drive").Visible, Stored, Drive.Text, DS.Staging(0).MyWall.DFR_AP)
         ' typed into the Seismic tab's Ax and Az boxes and left with Tab, as a user does: kh 1.5 (refused; then a
-        ' mouse move over the drawing leaves the box (twice) for the command line), 0.35 (Yes to 0.4 g), 0 (one
+        ' mouse move over the drawing leaves the box (twice) for the command line), 0.35 (Yes to 0.3 g), 0 (one
         ' key); kv -1.2 (refused), 0
         Ribbon.SelectedTab = Ribbon.TabPages.Cast(Of TabPage)().First(Function(P) P.Text = "Seismic")
         Dim Command = W.Controls.Find("MTXT_Command", True).First(Function(C) C.Visible)
@@ -210,7 +210,7 @@ Module MainWindowRun
         W.Close()
     End Sub
 
-    ''' <summary>No, as a user leaving a new project without saving it (or keeping an option to the stage shown); OK to a refusal; Yes to a kh of 0.4 g.</summary>
+    ''' <summary>No, as a user leaving a new project without saving it (or keeping an option to the stage shown); OK to a refusal; Yes to a kh of 0.3 g.</summary>
     Private Sub AnswerSaveQuestion()
         For Each F In Application.OpenForms.Cast(Of Form)().Where(Function(M) M.Visible AndAlso M.GetType().Name = "MessageBoxForm").ToList()
             If Closing Then Console.WriteLine("CLOSINGQUESTION " & F.Text)

@@ -85,9 +85,9 @@ Public Class MainWindowTests
         Dim Lines = Output.Split({vbLf}, StringSplitOptions.None).Select(Function(L) L.Trim())
         ' each refusal told once with the box's title, though the next mouse move validates the box again
         Assert.Equal({"REFUSAL Horizontal seismic coefficient Ax (kh)", "REFUSAL Vertical seismic coefficient Az"}, Lines.Where(Function(L) L.StartsWith("REFUSAL")).ToArray())
-        ' a refused kh or kv stays out of the stage (the box keeps what was typed); Yes to 0.4 g stores 0.4; a 0
+        ' a refused kh or kv stays out of the stage (the box keeps what was typed); Yes to 0.3 g stores 0.3; a 0
         ' typed (one key) is taken
-        Assert.Equal({"SEISMICBOX held ax=0.1 az=0", "SEISMICBOX RTXT_EQ_Ax 1.5 ax=0.1 az=0 box=1.5", "SEISMICBOX RTXT_EQ_Ax 0.35 ax=0.4 az=0 box=0.400",
+        Assert.Equal({"SEISMICBOX held ax=0.1 az=0", "SEISMICBOX RTXT_EQ_Ax 1.5 ax=0.1 az=0 box=1.5", "SEISMICBOX RTXT_EQ_Ax 0.35 ax=0.3 az=0 box=0.300",
                       "SEISMICBOX RTXT_EQ_Ax 0 ax=0 az=0 box=0.000", "SEISMICBOX RTXT_EQ_Az -1.2 ax=0 az=0 box=-1.2", "SEISMICBOX RTXT_EQ_Az 0 ax=0 az=0 box=0.000"},
                      Lines.Where(Function(L) L.StartsWith("SEISMICBOX")).ToArray())
     End Sub

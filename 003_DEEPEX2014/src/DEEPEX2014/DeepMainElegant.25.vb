@@ -344,7 +344,7 @@ Partial Public Class DeepMainElegant
                 MSg += Lstr(5105)
                 MB_Result = MsgBox(MSg, MsgBoxStyle.YesNo, Lstr(5106))
                 If MB_Result = vbYes Then
-                    sender.text = 0.4
+                    sender.text = 0.3
                 End If
             End If
 
@@ -354,7 +354,7 @@ Partial Public Class DeepMainElegant
                 MSg += Lstr(5108)
                 MB_Result = MsgBox(MSg, MsgBoxStyle.YesNo, Lstr(5106))
                 If MB_Result = vbYes Then
-                    sender.text = -0.4
+                    sender.text = -0.3
                 End If
             End If
 
@@ -439,7 +439,9 @@ Partial Public Class DeepMainElegant
         Try
             KeyPressed = e.KeyValue.ToString
             If KeyPressed = "13" Then
-                Call RTXT_EQ_B_Validated(sender, NoArgs)
+                Dim CancelArgs As New System.ComponentModel.CancelEventArgs()
+                Call RTXT_EQ_B_Validating(sender, CancelArgs)
+                If Not CancelArgs.Cancel Then Call RTXT_EQ_B_Validated(sender, NoArgs)
             End If
 
         Catch ex As Exception
