@@ -261,7 +261,8 @@ Partial Public Class DeepMainElegant
         Dim nDS_Parent As Integer
         Dim CurStage As Integer = -1
         Try
-
+            nDS_Parent = nDesignSection
+            nDS_Parent = GetMyDSparent(Project3D.DesignSections, nDS_Parent)
             ' Command 3. The icon comes from the CustomTrap button.
             ApplyUpdateCommandWithAsk(3, False, False, False, 0)
             RibbonDrop_Drive.SmallImages.SetImage(Elegant.Ui.RibbonGroupState.Normal, RBTM_Drive_CustomTrap.SmallImages.GetImage(Elegant.Ui.RibbonGroupState.Normal))
