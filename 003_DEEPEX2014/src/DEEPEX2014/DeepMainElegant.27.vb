@@ -395,6 +395,7 @@ Partial Public Class DeepMainElegant
         'Make the change only for the root element
         ndstemp = GetMyDSparent(Project3D.DesignSections, ndstemp, True)
         Dim saved_newvaltemp As Double
+        Dim savedB As Boolean = False
         Try
             txtval = RTXT_Wall2_D.Text
             Dim arlist As List(Of Integer) = GenerateWallListForSecondWall()
@@ -403,7 +404,8 @@ Partial Public Class DeepMainElegant
                 Select Case Project3D.DesignSections(ndstemp).Staging(nni).MyWall.DFrictionType
                     Case 1
                         'Diaphragm wall, friction angle in PERCENT
-                        If kn = 0 Then
+                        If Not savedB Then
+                            savedB = True
                             Dim newvaltemp As Double = txtval
                             ReturnAdjustedValueToPercentage(newvaltemp)
                             'Set the correct value. If it is different, then change the text box text
@@ -446,6 +448,7 @@ Partial Public Class DeepMainElegant
         'Make the change only for the root element
         ndstemp = GetMyDSparent(Project3D.DesignSections, ndstemp, True)
         Dim saved_newvaltemp As Double
+        Dim savedB As Boolean = False
         Try
             txtval = RTXT_Wall2_Drive.Text
             Dim arlist As List(Of Integer) = GenerateWallListForSecondWall()
@@ -454,7 +457,8 @@ Partial Public Class DeepMainElegant
                 Select Case Project3D.DesignSections(ndstemp).Staging(nni).MyWall.DFrictionType
                     Case 1
                         'Diaphragm wall, friction angle in PERCENT
-                        If kn = 0 Then
+                        If Not savedB Then
+                            savedB = True
                             Dim newvaltemp As Double = txtval
                             ReturnAdjustedValueToPercentage(newvaltemp)
                             'Set the correct value. If it is different, then change the text box text
