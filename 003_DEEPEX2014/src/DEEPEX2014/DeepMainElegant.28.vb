@@ -217,8 +217,8 @@ Partial Public Class DeepMainElegant
                     ' The right wall only changes when the section uses it and has walls;
                     ' otherwise a choice of 1 only updates the icon.
                     If Project3D.DesignSections(nDS).UseRightWall And Project3D.DesignSections(nDS).GetNumberOfWalls() > 0 Then
-                        Project3D.DesignSections(nDS).Staging(1).S(CurSinDS).Multi_Fixed = Project3D.DesignSections(nDS).Staging(0).S(CurSinDS).Multi_Fixed
-                        Project3D.DesignSections(nDS).Staging(1).S(CurSinDS).Multi_DistributeF = Project3D.DesignSections(nDS).Staging(0).S(CurSinDS).Multi_DistributeF
+                        Project3D.DesignSections(nDS).Staging(1).S(CurSinDS).Multi_Fixed = True
+                        Project3D.DesignSections(nDS).Staging(1).S(CurSinDS).Multi_DistributeF = True
                     End If
                 End If
             Catch ex As Exception
