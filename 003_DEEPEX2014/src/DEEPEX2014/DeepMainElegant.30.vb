@@ -106,7 +106,7 @@ Partial Public Class DeepMainElegant
 			End Try
 
 		Catch ex As Exception
-
+			MsgBox(ex.Message)
 		End Try
 
 		' This runs outside the Try, so the water boxes and views refresh even when the edit above
@@ -503,7 +503,9 @@ Partial Public Class DeepMainElegant
 		Dim oldUnitSys As Integer
 		Dim frm25 As New FRM_UnitsChange(Project3D.GeneralInfo.UnitSystem)
 		' Cancelling the units dialog also cancels the wizard.
-		If Not frm25.GetVals Then Exit Sub
+		Dim bUnitsOk As Boolean = frm25.GetVals
+		frm25.Dispose()
+		If Not bUnitsOk Then Exit Sub
 
 		oldUnitSys = Project3D.GeneralInfo.UnitSystem
 		If oldUnitSys <> unitTemp Then
@@ -515,6 +517,7 @@ Partial Public Class DeepMainElegant
 		Dim frm10 As New FRM_Wizard(nDesignSection)
 		' The tabs are rebuilt for the problem type chosen in the wizard.
 		Call WizardTabsRegen(nDesignSection, frm10.MyProblemType)
+		frm10.Dispose()
 	End Sub
 #End Region
 
