@@ -226,7 +226,7 @@ Partial Public Class DeepMainElegant
                     ChangeMade = True
                     Exit Try
 
-                ElseIf Project3D.DesignSections(nDS).Stages(nSTage).Drive_PressureMethod = _
+                ElseIf Project3D.DesignSections(nDS).Staging(nWall).S(nSTage).Drive_PressureMethod = _
                         uc_DriveResistList.DriveMethods.DriveMode_ManualEAB Then
                     'Exception!!!! Set wall to -1 so the method applies to all walls here:
                     If Me.CHK_UseWall.GetItemCheckState(0) = CheckState.Checked And _
@@ -239,7 +239,7 @@ Partial Public Class DeepMainElegant
                     ChangeMade = True
                     Exit Try
 
-                ElseIf Project3D.DesignSections(nDS).Stages(nSTage).Drive_PressureMethod = _
+                ElseIf Project3D.DesignSections(nDS).Staging(nWall).S(nSTage).Drive_PressureMethod = _
                         uc_DriveResistList.DriveMethods.DriveMode_StepTwo Then
                     'Exception!!!! Set wall to -1 so the method applies to all walls here:
                     If Me.CHK_UseWall.GetItemCheckState(0) = CheckState.Checked And _
@@ -316,7 +316,7 @@ Partial Public Class DeepMainElegant
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, lstr(5000))
         End Try
 
         'Do something to make sure everything is marked as un-linked.
@@ -473,7 +473,7 @@ UpdateDesignSection:
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, lstr(5000))
         End Try
 
         'Do something to make sure everything is marked as un-linked.
