@@ -156,8 +156,9 @@ Partial Public Class DeepMainElegant
         sMsg = lstr(5162) & vbNewLine
         sMsg = sMsg & lstr(5160)   ' Define message.
         If MsgBox(sMsg, vbYesNo, sTitle) = vbYes Then
-            ' Clears every material change of the section on screen, whatever its stage.
-            Project3D.DesignSections(nDesignSection).MAT_Changes.Clear()
+            ' Clears every material change of the parent section, whatever its stage.
+            MyBackUp.BackUpProject(Project3D, 1, DesignSection.ListOfLinkedDS(Project3D.DesignSections, mApp))
+            Project3D.DesignSections(mApp).MAT_Changes.Clear()
         End If
         ExamineAllLinks(mApp, Project3D.DesignSections)
         Me.Invalidate()
@@ -374,7 +375,7 @@ Partial Public Class DeepMainElegant
         If tMult <> "" And c.Name <> "" And c.Text <> "" Then
             objWriter.WriteLine("""" & tMult & """" & c.Name & """;""" & c.Text() & """;""""")
         End If
-        If c.Controls.Count > 0 Then
+        If c.Controls.Count > 0 AndAlso Not TypeOf (c) Is TabControl Then
             For Each Ctrl2 In c.Controls
                 elencaLabel(Ctrl2, objWriter)
             Next
