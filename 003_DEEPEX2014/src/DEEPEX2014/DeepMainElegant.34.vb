@@ -374,7 +374,7 @@ Partial Public Class DeepMainElegant
 
         Next i
 
-        If cloughNum >= 0 Then
+        If cloughNum > 0 Then
             Dim excavCost As New FRM_ResultDiagram_new(15, nDesignSection, Project3D.DesignSections(nDesignSection).StageCur, _
                                 nWINDEX)
             excavCost.Show()
@@ -406,7 +406,7 @@ Partial Public Class DeepMainElegant
             End If
         Next i
 
-        If cloughNum >= 0 Then
+        If cloughNum > 0 Then
             Dim excavCost As New FRM_ResultDiagram_new(16, nDesignSection, Project3D.DesignSections(nDesignSection).StageCur, _
                                 nWINDEX)
             excavCost.Show()
