@@ -364,7 +364,7 @@ Partial Public Class DeepMainElegant
             Try
                 Dim J As Integer
                 Dim Act As Integer
-                For J = 0 To Project3D.DesignSections(markSection).Soil_Changes.Count - 1
+                For J = Project3D.DesignSections(markSection).Soil_Changes.Count - 1 To 0 Step -1
                     Act = Project3D.DesignSections(markSection).Soil_Changes(J).nACT
                     ' Only soil changes whose nACT equals the current stage are deleted. Changes
                     ' in other stages stay.
@@ -479,6 +479,8 @@ Partial Public Class DeepMainElegant
                 txt = RTB_AutoITA_EQ.Text
             Case 5
                 txt = RTB_AutoFHWA.Text
+            Case 6
+                txt = RTB_BS8081_1989.Text
 
         End Select
 
