@@ -30,7 +30,7 @@ Partial Public Class DeepMainElegant
 
     Private Sub RBTM_EQ_User_Click(sender As System.Object, e As System.EventArgs) Handles RBTM_EQ_User.Click
 
-        TLST_EQMethod_Select(3, RBTM_EQ_WoodManual.Name.ToString)
+        TLST_EQMethod_Select(3, RBTM_EQ_User.Name.ToString)
         Dim MyText As String
         MyText = CType(IIf(LangNumber = 1, "Utente", "User"), String)
 
@@ -66,7 +66,7 @@ Partial Public Class DeepMainElegant
     End Sub
 
     Private Sub RBTM_EQ_Mononobe_Click(sender As System.Object, e As System.EventArgs) Handles RBTM_EQ_Mononobe.Click
-        TLST_EQMethod_Select(5, RBTM_EQ_WoodManual.Name.ToString)
+        TLST_EQMethod_Select(5, RBTM_EQ_Mononobe.Name.ToString)
         Dim MyText As String
         MyText = CType(IIf(LangNumber = 1, "MO", "Mononobe"), String)
 
@@ -103,7 +103,7 @@ Partial Public Class DeepMainElegant
         SetAnalysisTypeButton(False, False, True, RBTM_Analysis_FEM, "Finite Elements")
     End Sub
     Private Sub RBTM_Analysis_FEM_LEM_Click(sender As System.Object, e As System.EventArgs) Handles RBTM_Analysis_FEM_LEM.Click
-        SetAnalysisTypeButton(True, False, True, RBTM_Analysis_FEM, "LEM + FEM")
+        SetAnalysisTypeButton(True, False, True, RBTM_Analysis_FEM_LEM, "LEM + FEM")
     End Sub
 
     ''' <summary>
@@ -385,8 +385,8 @@ Partial Public Class DeepMainElegant
         UseCB = True
         USEMULTI = False
         With RibbonDrop_SCODE
-            .SmallImages.SetImage(RibbonGroupState.Default, RBTM_SCODE_ITA3.SmallImages.GetImage(RibbonGroupState.Default))
-            .LargeImages.SetImage(RibbonGroupState.Default, RBTM_SCODE_ITA3.LargeImages.GetImage(RibbonGroupState.Default))
+            .SmallImages.SetImage(RibbonGroupState.Default, RBTM_SCODE_ITA5.SmallImages.GetImage(RibbonGroupState.Default))
+            .LargeImages.SetImage(RibbonGroupState.Default, RBTM_SCODE_ITA5.LargeImages.GetImage(RibbonGroupState.Default))
         End With
 
 
