@@ -196,9 +196,11 @@ Partial Public Class DeepMainElegant
         RTXT_Wall1_D.Enabled = True
         RTXT_Wall1_D.Text = val1
         Project3D.DesignSections(pDS).Staging(0).MyWall.DFrictionType = myType
+        Project3D.DesignSections(pDS).Staging(0).ApplyWallFrictionUse(True, True)
         If pDS <> nDesignSection Then
             Try
                 Project3D.DesignSections(nDesignSection).Staging(0).MyWall.DFrictionType = myType
+                Project3D.DesignSections(nDesignSection).Staging(0).ApplyWallFrictionUse(True, True)
             Catch ex As Exception
 
             End Try
