@@ -212,7 +212,7 @@ Partial Class DeepMainElegant
         Else
             MBB = "At-rest"
         End If
-
+        MB = True
         RibbonDrop_Resist.Text = RibbonDrop_Resist.Tag & vbCrLf & MBB
         If MB = True Then
             RibbonDrop_Resist.ScreenTip.Text = "Double click."
