@@ -275,7 +275,7 @@ modsArr(I)).SlopeSR(0).SoilCode_Case, False)
                 SN &= lstr(5182) & vbNewLine
 
                 ' The prompt is shown only when this check returns True.
-                If GeneralCodeModes(vv).ExamineDSconsistentWithCodeMode(Project3D.DesignSections(nnum), SN) Then
+                If GeneralCodeModes(vv).ExamineDSconsistentWithCodeMode(Project3D.DesignSections(modsArr(nnum)), SN) Then
                     st = lstr(5183)
                     If MsgBox(SN, vbYesNo, st) = vbYes Then
                         ' Accepting pushes the code mode's structural settings to every section in
