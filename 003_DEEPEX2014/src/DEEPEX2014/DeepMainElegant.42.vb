@@ -117,10 +117,9 @@ Partial Public Class DeepMainElegant
     Private Sub BTN_ModelTransparent_Clicked(sender As Object, e As EventArgs) Handles BTN_ShowTransparent.Click
 
         Try
-            ' Only switching transparency on redraws, and only for a calculated section. Switching
-            ' it off redraws nothing here.
+            ' Switching transparency on or off redraws, but only for a calculated section.
             ShowTransparentModel = BTN_ShowTransparent.Pressed
-            If (ShowTransparentModel = True And Project3D.DesignSections(nDesignSection).IsCalculated = True) Then refreshViews()
+            If (Project3D.DesignSections(nDesignSection).IsCalculated = True) Then refreshViews()
         Catch ex As Exception
         End Try
 
@@ -163,14 +162,13 @@ Partial Public Class DeepMainElegant
     Sub clearTabs()
 
         Dim tabPg As System.Windows.Forms.TabPage
-        For Each tabPg In TabControlDesignSection.TabPages
+        For Each tabPg In TabControlDesignSection.TabPages.Cast(Of System.Windows.Forms.TabPage).ToList()
             If tabPg.Text = "Batch testing dialog" Then
             Else
                 TabControlDesignSection.TabPages.Remove(tabPg)
             End If
         Next
         tabFormHash.Clear()
-        TabControlDesignSection.TabPages.Clear()
 
     End Sub
 
@@ -316,8 +314,9 @@ Partial Public Class DeepMainElegant
     End Sub
 
     Private Sub RBTN_ShowDiagrams_Click(sender As Object, e As EventArgs) Handles RBTN_ShowDiagrams.Click
-        Dim frm As New FRM_Diagrams(nDesignSection)
-        frm.ShowDialog()
+        Using frm As New FRM_Diagrams(nDesignSection)
+            frm.ShowDialog()
+        End Using
     End Sub
 
     Private Sub BTN_CurrentSoilCodeSettings_Click(sender As Object, e As EventArgs) Handles LABEL_SOILCODE.DoubleClick
@@ -504,14 +503,15 @@ Partial Public Class DeepMainElegant
                 Dim tmpF As String
 
                 ' This takes the name after the last backslash, so "dir\a.dex" gives "a.dex".
-                ' BackUp_Directory must end with a separator. CopyFile does not overwrite, so an
-                ' existing backup makes it throw, and that is caught.
+                ' BackUp_Directory must end with a separator. CopyFile overwrites an existing
+                ' backup.
                 ibs = MyProjectFilename.LastIndexOf("\")
                 tmpF = MyProjectFilename.Substring(ibs + 1, MyProjectFilename.Length - ibs - 1).ToString
                 tmpF = BackUp_Directory & tmpF
-                My.Computer.FileSystem.CopyFile(MyProjectFilename, tmpF)
+                My.Computer.FileSystem.CopyFile(MyProjectFilename, tmpF, True)
             ElseIf response = DialogResult.Cancel Then
                 e.Cancel = True
+                Exit Sub
             Else
                 ' Choosing No returns here, so window bounds, recent files, licence disconnect and
                 ' tab cleanup below do not run.
@@ -565,7 +565,7 @@ Partial Public Class DeepMainElegant
         Catch ex As Exception
         End Try
         Try
-            For i As Integer = Ribbon1.TabPages.Count - 1 To 0
+            For i As Integer = Ribbon1.TabPages.Count - 1 To 0 Step -1
                 Ribbon1.TabPages.RemoveAt(i)
             Next
         Catch ex As Exception
