@@ -33,6 +33,7 @@ Partial Public Class DeepMainElegant
             ' are left as they were.
             LoadCombinations_GenerateAllDS(Project3D.DesignSections, CurDS, LoadCombinations, Project3D)
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, MyProgName)
             Exit Sub
         End Try
         UpdateDesignSectionListAndTabs(CurDS)
@@ -163,7 +164,7 @@ Partial Public Class DeepMainElegant
             ' The project is backed up, including the sections linked to nDS, before the command
             ' changes it.
             MyBackUp.BackUpProject(Project3D, 1, MOD_DesignSectionClass.DesignSection.ListOfLinkedDS(Project3D.DesignSections, nDS))
-            DeepCommandCenters.ApplyUpdateCommandWithAsk(Project3D, nDS, Stage, ThisCommID, MyBoolVar, 0, True, Nothing, 0, I, Caption, Msg, True, False)
+            DeepCommandCenters.ApplyUpdateCommandWithAsk(Project3D, nDS, Stage, ThisCommID, MyBoolVar, 0, True, Nothing, 0, I, Caption, Msg, False, IsSure)
             Try
                 Update_GenTreeStageAssumptions(nDS, Stage, Project3D.DesignSections, Me.TREE_ALL, Project3D)
             Catch ex As Exception
@@ -306,6 +307,7 @@ Partial Public Class DeepMainElegant
             DHbasedFS = CDbl(Me.TXT_MSE_FS_GEO.Text)
             ' The factor is never below 1, so an entry of 0.8 is stored as 1.
             DHbasedFS = Math.Max(DHbasedFS, 1)
+            Me.TXT_MSE_FS_GEO.Text = DHbasedFS
             Dim oldName As Double
             oldName = Project3D.DesignSections(nDesignSection).Stages(sc).SoilReinforcementOpts.FS_GEO
             If DHbasedFS = oldName Then Exit Sub
@@ -350,7 +352,7 @@ Partial Public Class DeepMainElegant
             Try
                 Me.TXT_MSE_FS_GEO.Text = Project3D.DesignSections(nDS).Stages(sc).SoilReinforcementOpts.FS_GEO
             Catch exx As Exception
-                Me.TXT_Tieback_FS_Geo.Text = 1
+                Me.TXT_MSE_FS_GEO.Text = 1
             End Try
         End Try
         ExamineAllLinks(nDS, Project3D.DesignSections)
@@ -516,9 +518,11 @@ Partial Public Class DeepMainElegant
             ' becomes 0.95 or 1 and is never more than 1.
             If DHbasedFS > 0.95 Then
                 Msg = "Typical values are smaller than 0.95 for tendon structural strength. Would you like to use 0.95 (values above 1 will not be permitted)"
+                SpecialTXTboxIsValidating = True
                 If MsgBox(Msg, MsgBoxStyle.YesNo, MyProgName + ": Potentially unsafe value") = MsgBoxResult.No Then
                     maxFsSTR = 1
                 End If
+                SpecialTXTboxIsValidating = False
             End If
 
             DHbasedFS = Math.Min(DHbasedFS, maxFsSTR)
