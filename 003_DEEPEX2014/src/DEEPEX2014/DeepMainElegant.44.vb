@@ -98,15 +98,14 @@ Partial Public Class DeepMainElegant
             '----------------
             If DoAll Then
                 tempdown = 0
-                ' The loop runs up to nD, so nD moves to the last index here. The cracking check
-                ' and ExamineAllLinks below then use that last section.
-                nD = tempup
+                ' The loop runs up to tempup, so nD keeps the parent section for the cracking check
+                ' and ExamineAllLinks below.
 
             Else
                 tempdown = nD
                 tempup = nD
             End If
-            For i = tempdown To nD
+            For i = tempdown To tempup
                 '-----------
                 Project3D.DesignSections(i).UseServiceConcreteCodeIfApplicable = tempB
                 Call ResetCalculatedDesignSection(Project3D.DesignSections(i), False)
