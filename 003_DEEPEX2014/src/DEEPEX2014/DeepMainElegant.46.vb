@@ -614,9 +614,10 @@ Partial Class DeepMainElegant
             ' Quotes keep a path with spaces as one argument. If starting the process fails, the
             ' message shows the path tried.
             kt = """" + MYFILENAME + """"
-            Dim foo As New Process()
-            foo.StartInfo = New ProcessStartInfo("iexplore.exe", kt)
-            foo.Start()
+            Using foo As New Process()
+                foo.StartInfo = New ProcessStartInfo("iexplore.exe", kt)
+                foo.Start()
+            End Using
 
         Catch ex As Exception
             kt = lstr(5140) & vbCrLf
