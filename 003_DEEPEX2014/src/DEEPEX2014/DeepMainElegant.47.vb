@@ -332,9 +332,9 @@ Partial Public Class DeepMainElegant
             Try
                 OpenFileDialog1.Reset()
                 If LangNumber = 1 Then
-                    OpenFileDialog1.InitialDirectory = ParentDirectory + "DOC\ITA\Documentazione tecnica"
+                    OpenFileDialog1.InitialDirectory = fold
                 Else
-                    OpenFileDialog1.InitialDirectory = ParentDirectory + "DOC\ENG\Technical documentation"
+                    OpenFileDialog1.InitialDirectory = fold
                 End If
                 OpenFileDialog1.FileName = OpenFileDialog1.InitialDirectory
             Catch ex As Exception
