@@ -319,6 +319,8 @@ Partial Public Class DeepMainElegant
         Try
             Project3D.DesignSections(ParentDesignSection).Staging(0).S(ParentCurSTAGE).UseSlopeAutoSearchStartSurface = Me.TOG_SLP_USERAUTOSTART.Pressed
         Catch ex As Exception
+            MsgBox(ex.Message)
+            Exit Sub
 
         End Try
 
@@ -411,6 +413,8 @@ Partial Public Class DeepMainElegant
             Project3D.DesignSections(ParentDesignSection).Staging(0).S(ParentCurSTAGE).OptionStoreIntermediateSlopes = TOG_StoreIntermediateSurfaces.Pressed
 
         Catch ex As Exception
+            MsgBox(ex.Message)
+            Exit Sub
 
         End Try
         ExamineAllLinks(ParentDesignSection, Project3D.DesignSections)
