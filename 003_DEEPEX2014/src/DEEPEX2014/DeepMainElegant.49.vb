@@ -266,7 +266,7 @@ Partial Public Class DeepMainElegant
             ' another.
             For Each tbp As TabPage In TabControlDesignSection.TabPages
                 If tbp.Text.ToLower = "project plan" Then
-                    tbp.Focus()
+                    TabControlDesignSection.SelectTab(tbp)
                     ' Jumps past the tab creation. When the tab already exists, only the
                     ' Invalidate after the If runs.
                     GoTo PlanTabFound
