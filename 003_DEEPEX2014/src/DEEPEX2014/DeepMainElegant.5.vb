@@ -119,10 +119,10 @@ Partial Public Class DeepMainElegant
         My.Application.ChangeUICulture("en-US")
 
         ' you could set it to your native language..."fr-CA" for example.
-        My.Application.Culture.DateTimeFormat.ShortDatePattern = "MM/dd/yyyy"
         ' The thread culture is also set explicitly, with the same en-US values.
         Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
         Thread.CurrentThread.CurrentUICulture = New Globalization.CultureInfo("en-US")
+        My.Application.Culture.DateTimeFormat.ShortDatePattern = "MM/dd/yyyy"
 
         ' Tag holds the title prefix that is used later to build Me.Text.
         Me.Tag = MyProgName & " 2025 (" & My.Application.Info.Version.ToString & "): "
@@ -650,6 +650,7 @@ Partial Public Class DeepMainElegant
                     MessageBox.Show(ex.ToString, Reports.lstr(MyValue))
 
                     Me.Close()
+                    Exit Sub
 
 
                 End Try
