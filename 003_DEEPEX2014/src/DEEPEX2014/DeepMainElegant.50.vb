@@ -25,9 +25,10 @@ Partial Public Class DeepMainElegant
             RBTN_Results_Global.Pressed = 1
             DrawMyResults(18) = 1
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
         End Try
         ' Closing and refreshing sit after the Try, so they run even when the analysis throws, and
-        ' that exception is swallowed.
+        ' that exception is reported in a message box.
         myScratchWriter.CloseFile()
         refreshViews()
     End Sub
@@ -88,6 +89,7 @@ Partial Public Class DeepMainElegant
             End If
 
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
         End Try
     End Sub
 
@@ -492,6 +494,7 @@ Partial Public Class DeepMainElegant
         AutoSaveResultsB = True
 
         For Each TestFile In TestFiles
+            Dim B2Started As Boolean = False
             Try
                 OutWriter1.WriteMSG("<START>")
                 OutWriter1.WriteMSG("<FILE> " & TestFile.Name.ToString)
@@ -511,6 +514,7 @@ Partial Public Class DeepMainElegant
                 SaveProject()
 
                 OutWriter2.WriteMSG("<START>")
+                B2Started = True
                 OutWriter2.WriteMSG("<FILE> " & TestFile.Name.ToString)
                 ' Reopening the saved copy and recalculating makes B2 show only what survives a
                 ' save and load, for comparison against B1.
@@ -522,8 +526,10 @@ Partial Public Class DeepMainElegant
                 OutWriter2.WriteTableDataString(SummaryTable, vbTab)
             Catch ex As Exception
                 OutWriter1.WriteMSG("<NOCALC>")
+                If B2Started Then OutWriter2.WriteMSG("<NOCALC>")
             End Try
             OutWriter1.WriteMSG("<END>")
+            If B2Started Then OutWriter2.WriteMSG("<END>")
         Next
         OutWriter1.CloseFile()
         OutWriter2.CloseFile()
