@@ -116,6 +116,9 @@ Partial Public Class DeepMainElegant
 
         Show_AnalysisSummary = True
 
+        Global_IncludeResultsB = False
+        Global_IgnoreResultsB = False
+
 
     End Sub
 
@@ -280,6 +283,9 @@ Partial Public Class DeepMainElegant
                 '***************************************** END OF SAVED FILE ANALYIS *************************************************
 
             Catch ex As Exception
+                Global_IncludeResultsBatchB = False
+                Global_IgnoreResultsB = True
+                Global_IncludeResultsB = False
                 MyDestination.WriteMSG("<NOCALC>")
             End Try
 
