@@ -530,7 +530,7 @@ L0:
                 FileOpen(tFile, mystr, OpenMode.Output)
                 PrintLine(tFile, Aps)
                 FileClose(tFile)
-                If Not VersionIsQuayWallOnly And VersionIsMSEWALLOnly Then
+                If Not VersionIsQuayWallOnly And Not VersionIsMSEWALLOnly Then
                     Dim myfrmAbout As New FRM_HoloDeepEX_About
                     Dim SetAccessories As New FRM_ModulesExplain
                 End If
