@@ -124,11 +124,12 @@ Partial Public Class DeepMainElegant
     End Sub
     Public Sub Update_TreeALL(ByRef TR As TreeView, UpdateALL As Boolean, updateItem1 As Integer, ByRef ExpandItem1 As Boolean)
 
-        ' Any error while rebuilding the tree is discarded without telling the user.
+        ' Any error while rebuilding the tree is shown to the user, except in silent runs.
         Try
             Update_GenTree(TR, Project3D.DesignSections, Project3D.Soils, Project3D.Borings, Project3D.Buildings, Project3D.Footings,
     Project3D.Tiebacks, Project3D.Struts, Project3D.Slabs, UpdateALL, updateItem1, ExpandItem1, Project3D)
         Catch ex As Exception
+            If Not RunInSilentMode Then MsgBox(ex.Message, MsgBoxStyle.OkOnly, MyProgName)
         End Try
 
     End Sub
