@@ -17,9 +17,9 @@ Partial Public Class DeepMainElegant
     Private Function SelectedTreeAllPath_Action_3D(ByRef Ns() As Integer, ByRef ActionType As Integer, ByRef P3 As MOD_3D_Project.Project3D_Deep) As Boolean
         Dim Result As Boolean = False
         Dim cancel As Integer
-        ' Any exception from the branches below is caught and dropped, including an index in Ns
-        ' that does not exist in its collection. The function then still refreshes the views and
-        ' returns the result set so far.
+        ' Any exception from the branches below is caught and shown to the user, including an index
+        ' in Ns that does not exist in its collection. The function then still refreshes the views and
+        ' returns the result set so far. With no node selected (Ns Nothing) nothing is shown.
         Try
             Select Case Ns(0)
                 Case 0 ' 3D project
@@ -242,7 +242,6 @@ Partial Public Class DeepMainElegant
                                             P3.Anchors3D(cancel).AutoAngle = True
                                             P3.Anchors3D(cancel).angleZ = 20
 
-                                            MOD_UNDO.MyBackUp.BackUpProject(P3, 28, Nothing)
                                             Dim FRM3A As New FRM_3DAnchors(P3.Anchors3D)
 
                                             Try : FRM3A.Dispose() : Catch ex As Exception : End Try
@@ -1328,9 +1327,9 @@ Partial Public Class DeepMainElegant
                     End Select
             End Select
         Catch ex As Exception
-
+            If Ns IsNot Nothing Then MsgBox(ex.Message, MsgBoxStyle.Exclamation, ModMain.MyProgName)
         End Try
-        ' Reached after normal completion and after any exception swallowed above, but not after
+        ' Reached after normal completion and after any exception reported above, but not after
         ' the Return statements inside the branches. Those branches refresh the tree and model
         ' themselves, or not at all. An error while refreshing the views is ignored too.
         Try
