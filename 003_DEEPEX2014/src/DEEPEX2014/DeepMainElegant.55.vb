@@ -489,10 +489,10 @@ L0:
                     ' which receives it to fill.
                     Project3D.DesignSections(nDesignSection).Staging(0).S(i).SlopeSur = New SlidingSurface
                     Try
-                        tabFormHash.Item(TabControlDesignSection.SelectedTab).DrawDuringAutoSearch = False
                         For Each frm In tabFormHash.Values
-                            frm.DrawDuringAutoSearch = True
+                            frm.DrawDuringAutoSearch = False
                         Next
+                        tabFormHash.Item(TabControlDesignSection.SelectedTab).DrawDuringAutoSearch = True
                     Catch ex As Exception
                     End Try
 
