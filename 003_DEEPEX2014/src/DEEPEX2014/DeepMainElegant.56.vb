@@ -236,8 +236,8 @@ Partial Public Class DeepMainElegant
             Else
 
                 Dim ASForm As New FRM_ActiveSearchTest(True, True)
-                ' When GetVals returns False, no search runs and MsgBox shows empty text and
-                ' title. The result toggle is still pressed.
+                ' When GetVals returns False, no search runs and no message box or result
+                ' toggle follows.
                 If ASForm.GetVals Then
 
                     Dim MyTestSlopeSur As New SlidingSurface
@@ -286,10 +286,12 @@ Partial Public Class DeepMainElegant
                 End If
             End If
 
-            MsgBox(MyMsg, , MyMsgt)
+            If MyMsg <> "" Then
+                MsgBox(MyMsg, , MyMsgt)
 
-            RBTN_Results_Global.Pressed = True
-            DrawMyResults(18) = True
+                RBTN_Results_Global.Pressed = True
+                DrawMyResults(18) = True
+            End If
 
         Catch ex As Exception
             MsgBox(ex.ToString)
