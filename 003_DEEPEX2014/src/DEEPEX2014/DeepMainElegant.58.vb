@@ -448,12 +448,12 @@ Partial Public Class DeepMainElegant
             Dim varindex As Integer = 0
             Dim step1 As Single = 40
             ' 41 rows (step1 = 40) of three points each: the left face, centreline and right face
-            ' of the wall. y = varvert / step1 * (Top - L) runs from 0 to Top - L; e.g. Top = 0
+            ' of the wall. y = Top - varvert / step1 * L runs from Top to Top - L; e.g. Top = 0
             ' and L = 20 give a row every 0.5 down to -20.
             For varvert As Integer = 0 To step1
-                Dim LL As New calnotoCad.sTopoPointType(New calnotoCad.sVertexType(wall0.X, varvert / step1 * (wall0.Top - wall0.L)))
-                Dim LM As New calnotoCad.sTopoPointType(New calnotoCad.sVertexType(wall0.X + wall0.W / 2.0, varvert / step1 * (wall0.Top - wall0.L)))
-                Dim LR As New calnotoCad.sTopoPointType(New calnotoCad.sVertexType(wall0.X + wall0.W, varvert / step1 * (wall0.Top - wall0.L)))
+                Dim LL As New calnotoCad.sTopoPointType(New calnotoCad.sVertexType(wall0.X, wall0.Top - varvert / step1 * wall0.L))
+                Dim LM As New calnotoCad.sTopoPointType(New calnotoCad.sVertexType(wall0.X + wall0.W / 2.0, wall0.Top - varvert / step1 * wall0.L))
+                Dim LR As New calnotoCad.sTopoPointType(New calnotoCad.sVertexType(wall0.X + wall0.W, wall0.Top - varvert / step1 * wall0.L))
                 LL.name = "LL" & varindex.ToString
                 LM.name = "LM" & varindex.ToString
                 LR.name = "LR" & varindex.ToString
