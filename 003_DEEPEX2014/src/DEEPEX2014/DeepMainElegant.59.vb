@@ -111,6 +111,7 @@ Partial Public Class DeepMainElegant
             Exit Sub
 
         ElseIf e.Result.Text.ToLower = "voice on" Then
+            DeepVoiceIsOn = True
             TOG_Speech.Pressed = True
 
             TXT_Speech.Text = "Voice detection is on!"
@@ -142,9 +143,9 @@ Partial Public Class DeepMainElegant
             If e.Result.Confidence >= 0.5 Then
 
                 If e.Result.Text <> "" Then TXT_Speech.Text = e.Result.Text
-                ' This is a substring test, so any text containing "and", even inside a longer
-                ' word, takes the multiple-action path.
-                If e.Result.Text.ToLower.Contains("and") Then
+                ' This is a whole-word test, so only text containing the separate word "and"
+                ' takes the multiple-action path.
+                If (" " & e.Result.Text.ToLower & " ").Contains(" and ") Then
                     DeepReco_MultipleActionCase(e)
                 Else
                     DeepReco_SingleActionCase(e)
@@ -402,6 +403,7 @@ L0:
 
         Dim sp As SpeechSynthesizer = New SpeechSynthesizer()
 
+        AddHandler sp.SpeakCompleted, Sub(s As Object, a As SpeakCompletedEventArgs) DirectCast(s, SpeechSynthesizer).Dispose()
         sp.SpeakAsync(text)
         ModMain.wait(3)
 
@@ -425,6 +427,7 @@ L0:
 
         ' This overload speaks synchronously, so the guard covers the whole phrase plus the wait.
         sp.Speak(SpS)
+        sp.Dispose()
 
         ModMain.wait(3)
 
@@ -447,6 +450,7 @@ L0:
         SpS = SpS & vbCrLf
         SpS = SpS & TextEnd
 
+        AddHandler sp.SpeakCompleted, Sub(s As Object, a As SpeakCompletedEventArgs) DirectCast(s, SpeechSynthesizer).Dispose()
         sp.SpeakAsync(SpS)
 
         ModMain.wait(3)
@@ -618,6 +622,7 @@ L0:
             Dim num As Integer = nDesignSection
 
             MySWlog.StartFile(num)
+            Try
 
             ' SheetPileList is shared through the type. It is cleared before and after each run,
             ' so no results carry over between runs.
@@ -645,7 +650,9 @@ L0:
             ' runs on the current section, not its parent.
             model.OptimizetModel(Project3D.DesignSections(num), ds, de, dsn, num, TXT_Anal_PRG, TXT_CalgMSG, ProgressBar1, 0, tabFormHash(TabControlDesignSection.SelectedTab), True, MySWlog, Project3D)
 
-            MySWlog.CloseFile()
+            Finally
+                MySWlog.CloseFile()
+            End Try
 
             ProgressBar1.Hide()
 
