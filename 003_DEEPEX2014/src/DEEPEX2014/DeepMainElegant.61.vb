@@ -492,9 +492,15 @@ Partial Public Class DeepMainElegant
         Dim ismpng As Boolean = False
         Dim createdBy As String = " "
         Dim FileSavedDate As String = " "
-        Dim bSuccess As Boolean
+        Dim bSuccess, hasFEM3D As Boolean
 
-        Call XML_DeepEX_Save.GetFromXMLfile(fileNamx, ismpng, createdBy, FileSavedDate, ver, Project3D, bSuccess)
+        bSuccess = XML_DeepEX_Save.GetFromXMLfile(fileNamx, ismpng, createdBy, FileSavedDate, ver, Project3D, hasFEM3D)
+
+        If Not bSuccess Then
+            MyTabsAreUpdatingNow = False
+            FileIsBeingOpened = False
+            Exit Sub
+        End If
 
         TOG_HideRoads.Pressed = Not CadMapperRoads.Draw
 
