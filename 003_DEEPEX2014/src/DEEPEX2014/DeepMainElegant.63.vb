@@ -182,7 +182,7 @@ Partial Public Class DeepMainElegant
             If Not (Slide_Date.Minimum = Slide_Date.Maximum) Then
                 ' TXT_Wait is in seconds. The interval has a floor of 100 ms, so "0" gives 100 ms
                 ' and "2" gives 2000 ms.
-                Dim waitMs As Integer = CInt(TXT_Wait.Text)
+                Dim waitMs As Integer = If(IsNumeric(TXT_Wait.Text), CInt(TXT_Wait.Text), 0)
                 waitMs = waitMs * 1000
                 waitMs = Math.Max(waitMs, 100)
                 sliderTimer.Interval = waitMs
@@ -331,9 +331,10 @@ Partial Public Class DeepMainElegant
         TOG_InclinometerStageSelectDX.Pressed = InclinometerMomentResult.ShowDXstage
         TOG_INCL_SHOW_FITTEDDX.Pressed = InclinometerMomentResult.ShowDXfitted
         TOG_SHOW_INCL_STAGE_MOMENT.Pressed = InclinometerMomentResult.ShowMstage
-        ' This sets the raw type as an index. UpdateDrawSiteMasterPlanViewOpts below then sets the
+        ' This sets the raw type as an index when it is within the eight entries.
+        ' UpdateDrawSiteMasterPlanViewOpts below then sets the
         ' combo again from the mapped DisplacementType, so its value is the one that remains.
-        CBX_DisplacementType.SelectedIndex = InclinoViewer.TYPE_GRAPH
+        If InclinoViewer.TYPE_GRAPH < 8 Then CBX_DisplacementType.SelectedIndex = InclinoViewer.TYPE_GRAPH
         CHK_ShowDisplacements.Checked = InclinoViewer.ShowDX
         UpdateDrawSiteMasterPlanViewOpts()
         UpdateConstructionTimeLineViewOptions()
