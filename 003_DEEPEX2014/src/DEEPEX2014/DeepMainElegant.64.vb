@@ -224,7 +224,7 @@ Partial Public Class DeepMainElegant
                     Next
                 Next
             Catch ex As Exception
-
+                MsgBox(ex.Message, , MyProgName & ": Error")
             End Try
 
 
@@ -273,7 +273,7 @@ Partial Public Class DeepMainElegant
                     Next
                 Next
             Catch ex As Exception
-
+                MsgBox(ex.Message, , MyProgName & ": Error")
             End Try
 
 
@@ -301,7 +301,7 @@ Partial Public Class DeepMainElegant
                 Next
             Next
         Catch ex As Exception
-
+            MsgBox(ex.Message, , MyProgName & ": Error")
         End Try
     End Sub
 
@@ -532,6 +532,7 @@ Partial Public Class DeepMainElegant
             current = Math.Max(0, Project3D.BuildingDamageCostProfiles.IndexOf(selected))
         End If
         Dim frm As New FRM_SelectFromList(lst, current, "")
+        current = frm.val
 
         If current < 0 Then Exit Sub
         Project3D.BuildingDamageCostAnalysis.ProfileTag = Project3D.BuildingDamageCostProfiles(current).TAG
