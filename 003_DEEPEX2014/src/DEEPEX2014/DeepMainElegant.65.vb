@@ -141,7 +141,7 @@ Partial Public Class DeepMainElegant
         Dim myMessage As String
         Dim vbResult As MsgBoxResult
         Try ' maybe exception if no surface exists 
-            ' An empty list throws here, and the empty Catch below swallows it. Shifting every
+            ' An empty list throws here, and the Catch below reports it. Shifting every
             ' point by the same offset puts the first point on TopLeftPTxy and keeps the spacing.
             ' For example, TopLeftPTxy.X = 1000 and L(0).X = 262.47 give DiffPlanX = 737.53.
             Dim DiffPlanX As Double = Project3D.TopLeftPTxy.X - L(0).X
@@ -180,7 +180,7 @@ Partial Public Class DeepMainElegant
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, , MyProgName & ": Error in surface generation")
         End Try
         refreshViews()
     End Sub
@@ -197,7 +197,7 @@ Partial Public Class DeepMainElegant
         Dim vbResult As MsgBoxResult
         Try ' maybe exception if no surface exists 
             ' Same rule as the non-grid version: the first point is moved onto TopLeftPTxy. An
-            ' empty list or a missing Surfaces3D(0) ends up in the silent Catch.
+            ' empty list or a missing Surfaces3D(0) ends up in the Catch, which reports it.
             Dim DiffPlanX As Double = Project3D.TopLeftPTxy.X - L(0).X
             Dim DiffPlanY As Double = Project3D.TopLeftPTxy.Y - L(0).Y
             For Each TP As sTopoPoint In L
@@ -230,7 +230,7 @@ Partial Public Class DeepMainElegant
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, , MyProgName & ": Error in surface generation")
         End Try
         refreshViews()
     End Sub
