@@ -153,9 +153,9 @@ Partial Public Class DeepMainElegant
 
         Dim PARentDS As Integer = GetMyDSparent(Project3D.DesignSections, nDesignSection)
         ' currprofileTAGs holds indices into SuProfiles. The same list is passed to the dialog and
-        ' read back afterwards as the selection. It is built from nDesignSection, but the result
-        ' is written to its parent section.
-        Dim currprofileTAGs As List(Of Integer) = SuProfile.ReturnIndexListAndClear(Project3D.DesignSections(nDesignSection).SuProfileTags, Project3D.SuProfiles)
+        ' read back afterwards as the selection. It is built from the parent section, which is
+        ' also where the result is written.
+        Dim currprofileTAGs As List(Of Integer) = SuProfile.ReturnIndexListAndClear(Project3D.DesignSections(PARentDS).SuProfileTags, Project3D.SuProfiles)
         ' The index list above is built even when this exits because there are no profiles.
         If Project3D.SuProfiles.Count = 0 Then Exit Sub
 
@@ -206,7 +206,7 @@ Partial Public Class DeepMainElegant
 
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, vbOKOnly, MyProgName & ": Error")
         End Try
 
     End Sub
@@ -287,7 +287,7 @@ Partial Public Class DeepMainElegant
             Project3D.TrimSurfaceTrianglesOutSideRegion()
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, vbOKOnly, MyProgName & ": Error")
         End Try
 
     End Sub
@@ -362,12 +362,12 @@ Partial Public Class DeepMainElegant
         Project3D.TransportStationPoints.Clear()
         Project3D.TransportStationPoints.AddRange(trasportCalculator.GenerateInterestPointFromSubwayLines(Project3D))
 
-        'second extruded structures
+        'second service levels 
+        Project3D.TransportServiceLevels = TransportAccessServiceLevel.GenerateDefault()
+
+        'then extruded structures
         Project3D.TransportSourcePoints.Clear()
         Project3D.TransportSourcePoints = trasportCalculator.GenerateListForAllExtrudedSTR(Project3D, Project3D.TransportServiceLevels)
-
-        'then service levels 
-        Project3D.TransportServiceLevels = TransportAccessServiceLevel.GenerateDefault()
 
         'and finally adjust to user needs
         Dim trsp As New FRM_TransportationServiceLevels(Project3D.TransportServiceLevels)
