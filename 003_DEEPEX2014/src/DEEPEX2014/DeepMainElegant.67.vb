@@ -239,8 +239,8 @@ Partial Public Class DeepMainElegant
     End Sub
 
     Private Sub VideoTimer_Tick(sender As System.Object, e As System.EventArgs) Handles VideoTimerdyn.Tick
-        ' SelectedIndex never exceeds Count - 1, so this test only fails on an empty list.
-        If CBX_dynamicTimestepView.SelectedIndex < CBX_dynamicTimestepView.Items.Count Then
+        ' The selection advances only while it is before the last step.
+        If CBX_dynamicTimestepView.SelectedIndex < CBX_dynamicTimestepView.Items.Count - 1 Then
             Project3D.DesignSections(nDesignSection).Stages(Project3D.DesignSections(nDesignSection).StageCur).currentDtIndex = CBX_dynamicTimestepView.SelectedIndex + 1
             ' Changing the selection raises SelectedIndexChanged, which stores the index on the
             ' clamped stage and redraws, so each tick draws one step.
@@ -414,6 +414,7 @@ Partial Public Class DeepMainElegant
             ' The command is applied to the parent section from the current section's stage.
             DeepCommandCenter.Apply_CalculationCommand(Project3D.DesignSections(mainSection), CUrrentstage, CommandType, TurnOn, 0, IncludeNonWallStages, True, 0, 0)
         Catch ex As Exception
+            MsgBox("Could not apply the command: " & ex.Message, MsgBoxStyle.OkOnly, MyProgName & ": Error")
         End Try
         Call ExamineAllLinks(mainSection, Project3D.DesignSections)
         refreshViews()
@@ -429,11 +430,12 @@ Partial Public Class DeepMainElegant
         Try
             Dim frm As New FRM_SoilReinfAnalysisOpts(Project3D.DesignSections(mainds), MainStage, -1)
             ' Links are examined only when the form returns values. Any exception from the form is
-            ' ignored.
+            ' reported to the user.
             If frm.GetVals = True Then
                 ExamineAllLinks(mainds, Project3D.DesignSections)
             End If
         Catch ex As Exception
+            MsgBox("Could not apply the soil reinforcement options: " & ex.Message, MsgBoxStyle.OkOnly, MyProgName & ": Error")
 
         End Try
     End Sub
