@@ -37,13 +37,13 @@ Partial Public Class DeepMainElegant
                     If MsgBox(strx, MsgBoxStyle.YesNo, MyProgName + ": Import from DXF") = MsgBoxResult.Yes Then
 
                         ' Alignments are added only after the user confirms the count. Any error
-                        ' while converting them is discarded and the project is left unchanged.
+                        ' while converting them is reported to the user.
                         Project3D.SubwayLines.AddRange(subways)
                         refreshViews()
                     End If
                 End If
             Catch ex As Exception
-
+                MsgBox(ex.ToString, MsgBoxStyle.OkOnly, MyProgName + ": Import from DXF")
             End Try
         End If
     End Sub
@@ -294,7 +294,7 @@ Partial Public Class DeepMainElegant
             ' PostProcesstype is set to 1 by mesh generation and to 2 after a calculation. At 0
             ' the mesh and structural model are built here first, so RecordModel has a model to
             ' record.
-            If Project3D.systematic3d.PostProcesstype = 0 Then
+            If IsNothing(Project3D.systematic3d) OrElse Project3D.systematic3d.PostProcesstype = 0 Then
                 Project3D.systematic3d = New systematicFEMmodel3D(Project3D, True, True)
                 Project3D.systematic3d.GenerateMesh()
                 Project3D.systematic3d.ConstructModel()
