@@ -198,6 +198,7 @@ Namespace DEEPEX2014
                     ExportToBIM()
                 End If
             Catch ex As Exception
+                MessageBox.Show("Error: " & ex.Message, "BIM Export Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
         End Sub
@@ -316,6 +317,7 @@ Namespace DEEPEX2014
                             aiResponseList.Add(content)
                         Next
                     Catch ex As Exception
+                        MessageBox.Show("Error: " & ex.Message, "AI Import Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Exit Sub
                     End Try
 
@@ -324,6 +326,8 @@ Namespace DEEPEX2014
                     Try
                         parsed = Newtonsoft.Json.Linq.JObject.Parse(aiResponseList(0))
                     Catch ex As Exception
+                        MessageBox.Show("Error: " & ex.Message, "AI Import Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        Exit Sub
                     End Try
                     Dim nicelyFormatted As String = parsed.ToString(Newtonsoft.Json.Formatting.Indented)
 
