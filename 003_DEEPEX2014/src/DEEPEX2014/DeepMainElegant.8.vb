@@ -508,7 +508,7 @@ Partial Public Class DeepMainElegant
 
         For i = 0 To Project3D.DesignSections.GetUpperBound(0)
             Project3D.DesignSections(i).MyInfo.Description = Project3D.DesignSections(nDesignSection).MyInfo.Description
-            Project3D.DesignSections(nDesignSection).ProjectInfo.Description = Project3D.DesignSections(nDesignSection).MyInfo.Description
+            Project3D.DesignSections(i).ProjectInfo.Description = Project3D.DesignSections(nDesignSection).MyInfo.Description
         Next
 
         'If lateral Unit systems differ, then convert.
