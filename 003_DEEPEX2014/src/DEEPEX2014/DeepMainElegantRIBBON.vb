@@ -229,12 +229,13 @@ Partial Public Class DeepMainElegant
             nWall = Max(nWall, 0)
             ' The table opens on the current stage of the active design section.
             Dim nAnalysis As Integer = Project3D.DesignSections(nDesignSection).StageCur
-            Dim t As New FRM_TableResults(nDesignSection, nWall, nAnalysis)
+            Using t As New FRM_TableResults(nDesignSection, nWall, nAnalysis)
 
             ' Releasing the toggle before the modal dialog opens makes it behave like a push
             ' button, so it never stays pressed after the table closes.
             RBTN_Results_Tables.Pressed = False
             t.ShowDialog()
+            End Using
         Catch ex As Exception
 
         End Try
