@@ -106,8 +106,8 @@ Namespace DEEPEX2014
             If fewid >= 0 Then
                 Dim zleft, zright, qleft, qright, qleftx, qrightx As Double
                 Dim zlength, horlength, horlength2 As Double
-                zleft = Math.Min(surc.z(0, 0), surc.z(1, 0))
-                zright = Math.Max(surc.z(0, 0), surc.z(1, 0))
+                zleft = Math.Min(surc.z(0, stg), surc.z(1, stg))
+                zright = Math.Max(surc.z(0, stg), surc.z(1, stg))
                 If walls(fewid).HasWallElements = False Then
                     For i As Integer = 1 To walls(fewid).wallNodes.Count - 1
                         ' A segment is loaded only if both of its nodes lie inside the load's
@@ -153,8 +153,8 @@ Namespace DEEPEX2014
                             If walls(fewid).wallelements(j).WallNodes(i - 1).y >= zleft And walls(fewid).wallelements(j).WallNodes(i - 1).y <= zright Then
                                 If walls(fewid).wallelements(j).WallNodes(i).y >= zleft And walls(fewid).wallelements(j).WallNodes(i).y <= zright Then
                                     zlength = Math.Sqrt((surc.z(1, stg) - surc.z(0, stg)) ^ 2)
-                                    horlength = Math.Sqrt((walls(fewid).WallNodes(i - 1).y - surc.z(0, stg)) ^ 2)
-                                    horlength2 = Math.Sqrt((walls(fewid).WallNodes(i).y - surc.z(0, stg)) ^ 2)
+                                    horlength = Math.Sqrt((walls(fewid).wallelements(j).WallNodes(i - 1).y - surc.z(0, stg)) ^ 2)
+                                    horlength2 = Math.Sqrt((walls(fewid).wallelements(j).WallNodes(i).y - surc.z(0, stg)) ^ 2)
                                     qleft = factor * ((horlength / zlength) * (surc.Qz(1, stg) - surc.Qz(0, stg)) + surc.Qz(0, stg))
                                     qright = factor * ((horlength2 / zlength) * (surc.Qz(1, stg) - surc.Qz(0, stg)) + surc.Qz(0, stg))
                                     qleftx = factor * ((horlength / zlength) * (surc.Qx(1, stg) - surc.Qx(0, stg)) + surc.Qx(0, stg))
