@@ -674,6 +674,9 @@ Partial Module MOD_DrawDeepEX2D
                     Next
                 End If
             End If
+            MyPath.Dispose()
+            ASolidBrush.Dispose()
+            MyPen.Dispose()
         End Sub
     End Class
 End Module
