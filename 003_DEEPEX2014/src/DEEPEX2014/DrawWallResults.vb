@@ -202,8 +202,12 @@ Partial Module MOD_DrawWallResults
                     g.DrawString(Math.Round(Max_CR, 3), MyFont, TextBrush, CSng(bX2 + 5), TempY)
                 End If
 
-
+                MyPath.Dispose()
             End If
+            MyPen.Dispose()
+            MyBrush.Dispose()
+            TextBrush.Dispose()
+            MyBrush1.Dispose()
 
         End Sub
 
@@ -283,8 +287,12 @@ Partial Module MOD_DrawWallResults
 
                 End If
 
-
+                MyPath.Dispose()
             End If
+            MyPen.Dispose()
+            MyBrush.Dispose()
+            TextBrush.Dispose()
+            MyBrush1.Dispose()
 
         End Sub
 
@@ -359,7 +367,12 @@ Partial Module MOD_DrawWallResults
                     g.DrawString(Math.Round(TempD, 3), MyFont, TextBrush, CSng(bX2 + 5), TempY)
 
                 End If
+                MyPath.Dispose()
             End If
+            MyPen.Dispose()
+            MyBrush.Dispose()
+            TextBrush.Dispose()
+            MyBrush1.Dispose()
         End Sub
 
         ''' <summary>
