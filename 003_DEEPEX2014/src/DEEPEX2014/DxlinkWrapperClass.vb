@@ -647,11 +647,11 @@ Partial Public Class DxLinkWrapperClass
 
                         Dim rec As CalnotoCad.sPolylineType = wiSb.addRectangle(WIT.Transform.Position.x, WIT.Transform.Position.y, WIT.Dimension.x, WIT.Dimension.y, "0")
                         rec.color = 6
-                        Dim l1 As New CalnotoCad.slineType(WIT.Transform.Position.x, WIT.Transform.Position.y, WIT.Transform.Position.x + WIT.Dimension.x, WIT.Transform.Position.y + WIT.Dimension.y, WIT.Dimension.y, "ByLayer")
+                        Dim l1 As New CalnotoCad.slineType(WIT.Transform.Position.x, WIT.Transform.Position.y, WIT.Transform.Position.x + WIT.Dimension.x, WIT.Transform.Position.y + WIT.Dimension.y, "0", "ByLayer")
                         l1.color = 6
                         l1.lineWeight = 35
                         wiSb.addEntity(l1, False)
-                        Dim l2 As New CalnotoCad.slineType(WIT.Transform.Position.x + WIT.Dimension.x, WIT.Transform.Position.y, WIT.Transform.Position.x, WIT.Transform.Position.y + WIT.Dimension.y, WIT.Dimension.y, "ByLayer")
+                        Dim l2 As New CalnotoCad.slineType(WIT.Transform.Position.x + WIT.Dimension.x, WIT.Transform.Position.y, WIT.Transform.Position.x, WIT.Transform.Position.y + WIT.Dimension.y, "0", "ByLayer")
                         l2.color = 6
                         l2.lineWeight = 35
                         wiSb.addEntity(l2, False)
@@ -1091,7 +1091,7 @@ Partial Public Class DxLinkWrapperClass
             Dim a As Double = sheet.Alpha
             Dim tf As Double = sheet.Tf
             Dim ttw As Double = sheet.Tw
-            Dim typ As Integer = CInt(sheet.Shape)
+            Dim typ As String = CStr(sheet.Shape)
             Dim part0, part1 As CalnotoCad.sVertexType
             ' IUS = 1 selects the first pair of scale constants; any other unit system selects the
             ' second pair.
@@ -2374,7 +2374,7 @@ Partial Public Class DxLinkWrapperClass
                             If hItem.usePosition Then
                                 sbItem = ComponentToSimpleBlock(bspac, hItem.Transform.Position.x, hItem.Length, hItem.Transform.Position.y, wale.isRotated, wale.AngleStartHor, wale.AngleEndHor)
                             Else
-                                sbItem = ComponentToSimpleBlock(bspac, currL, hItem.LengthFull, width, wale.isRotated, wale.AngleStartHor, wale.AngleEndHor)
+                                sbItem = ComponentToSimpleBlock(bspac, currL, hItem.Length, width, wale.isRotated, wale.AngleStartHor, wale.AngleEndHor)
                             End If
                             sb.addSimpleBlock(sbItem)
                         ElseIf hItem.Type = 2 Then
@@ -2509,7 +2509,7 @@ Partial Public Class DxLinkWrapperClass
                                         Dim distanceStart As Double = wj.x1
                                         Dim distanceL As Double = wj.x2 - wj.x1
                                         ' Each piece is drawn as a beam of the piece's length.
-                                        Dim sbi As CalnotoCad.sSimpleBlock = Beams.renderWithCutsLegacy(bs, 0, 0, 0, distanceL, 0, LayerNames.LayerBeams, True, 90 - wale.AngleStartHor, 90 + wale.AngleEndHor)
+                                        Dim sbi As CalnotoCad.sSimpleBlock = Beams.renderWithCutsLegacy(bs, 0, distanceStart - CutRectMask.x1 + AddBW_virtualDimStart, 0, distanceL, 0, LayerNames.LayerBeams, True, 90 - wale.AngleStartHor, 90 + wale.AngleEndHor)
                                         sbi.rotateAll(90)
                                         sb.addSimpleBlock(sbi)
 
@@ -2716,7 +2716,11 @@ Partial Public Class DxLinkWrapperClass
             Public Shared Function RenderAxis(ByRef insPnt As CalnotoCad.sVertexType, ByRef axis As GraphAxisDx, ByRef Laxis As GraphAxisDx, horDim As Double, ByVal txtHt As Double, ByVal layerName As String) As CalnotoCad.sSimpleBlock
                 Dim sb As New CalnotoCad.sSimpleBlock(layerName, "ByLayer")
 
-                renderDiagram(insPnt, axis, Laxis, horDim, 1, txtHt, "GRAPHS", True, True, False, True)
+                For Each blk As CalnotoCad.sSimpleBlock In renderDiagram(insPnt, axis, Laxis, horDim, 1, txtHt, "GRAPHS", True, True, False, True)
+                    For Each ent As CalnotoCad.sEntityGeneric In blk.entities
+                        sb.addEntity(ent, False)
+                    Next
+                Next
                 Return sb
             End Function
 
