@@ -222,10 +222,10 @@ Public Class EST_DR_n60
         End Try
     End Sub
     ''' <summary>
-    ''' This also handles TXT_n60.Validating alongside TXT_n60Validating, so N60 must lie between 0
-    ''' and 100. Either handler can cancel.
+    ''' This handles TXT_DR.Validating, so the relative density must lie between 0
+    ''' and 100. Cancelling keeps focus in the box.
     ''' </summary>
-    Private Sub TXT_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles TXT_n60.Validating
+    Private Sub TXT_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles TXT_DR.Validating
         Try
             Call ValidateNumber(sender)
             Dim valueasstr As Double = sender.text
