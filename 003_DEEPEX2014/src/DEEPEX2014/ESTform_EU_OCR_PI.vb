@@ -127,14 +127,12 @@ Public Class ESTform_EU_OCR_PI
                 ' ≈ 0.61. PI above 30 pushes past the PI 30 curve, because the PI 50 and PI 80
                 ' curves are only plotted and never feed the estimate.
                 Y(nColumns) = Y1(nColumns) - (Y1(nColumns) - Y2(nColumns)) * (Math.Exp(-0.03 * MyPIindex) - Math.Exp(0.0)) / (Math.Exp(-0.03 * 30) - Math.Exp(0.0))
-                Y(0) = Math.Round(Y(nColumns), 2)
+                Y(nColumns) = Math.Round(Y(nColumns), 2)
                 Y1(nColumns) = Math.Round(Y1(nColumns), 2)
                 Y2(nColumns) = Math.Round(Y2(nColumns), 2)
                 Y3(nColumns) = Math.Round(Y3(nColumns), 2)
                 Y4(nColumns) = Math.Round(Y4(nColumns), 2)
             Next
-
-            Y(0) = Y(1)
 
             Dim name As String = "Estimate PI= " & MyPIindex
             CorrelationValuePicker1.addCurve(New correlationControl.GraphCurve(name, System.Drawing.Color.Black, X, Y))
