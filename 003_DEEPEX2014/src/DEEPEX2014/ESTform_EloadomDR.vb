@@ -55,7 +55,7 @@ Public Class ESTform_EloadomDR
                 ' Curve values are built in unit system 2's scale and rescaled by the ratio of
                 ' UnitConvert s factors for any other system.
                 Mult = Mult * UnitConvert(1).s / UnitConvert(MyU - 1).s
-                MyL = 90
+                MyL = 85
             End If
             ' Each array holds MyL + 1 points, with x running from 15 to 15 + MyL.
             Dim x(MyL) As Double
