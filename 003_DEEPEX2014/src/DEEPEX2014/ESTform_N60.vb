@@ -173,6 +173,10 @@ Public NotInheritable Class ESTform_N60
 
     Private Sub TXT_nHAMMER_Validated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TXT_n.Validated
         ErrorProvider1.SetError(CType(sender, Control), "")
+        nSPT = TXT_SptAve.Text
+        SVE = TXT_SVE.Text
+        n = TXT_n.Text
+        UpdateEqN60(myMethod, nSPT, n, SVE, MyU)
     End Sub
 
     Private Sub TXT_nHammer_Validating(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles TXT_n.Validating
