@@ -338,6 +338,7 @@ Public Class ESTform_TiebackBond
             Next
             MyTxt = "M1, G1 - XP 94-240 (France)"
             Me.CorrelationValuePicker1.addCurve(New correlationControl.GraphCurve(MyTxt, Color.Orange, dpl, qs_Q_4))
+            Dim dplG3 As Double() = dpl
 
             'Construct Q5  (SG3, S1_A1)
             ReDim qs_Q_5(30), qs_Q_6(30), dpl(30)
@@ -354,7 +355,7 @@ Public Class ESTform_TiebackBond
             Me.CorrelationValuePicker1.addCurve(New correlationControl.GraphCurve(MyTxt, Color.Blue, dpl, qs_Q_6))
 
             MyTxt = "G3 - XP 94-240 (France)"
-            Me.CorrelationValuePicker1.addCurve(New correlationControl.GraphCurve(MyTxt, Color.Gray, dpl, qS1_2))
+            Me.CorrelationValuePicker1.addCurve(New correlationControl.GraphCurve(MyTxt, Color.Gray, dplG3, qS1_2))
 
             Me.CorrelationValuePicker1.SymbolSize = SymbolNum
             Me.CorrelationValuePicker1.Invalidate()
