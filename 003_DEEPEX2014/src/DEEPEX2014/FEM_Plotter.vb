@@ -565,6 +565,7 @@ Public Class FEM_Plotter
                     Dim B6 As New SolidBrush(Color.SlateGray)
 
                     g.DrawString(T.triangleid, myfontEL, B6, pt.X, pt.Y - 5)
+                    MyBrushEL.Dispose() : myfontEL.Dispose() : B6.Dispose()
 
                 End If
                 If NODEIDS_VISIBLE Then
@@ -579,6 +580,7 @@ Public Class FEM_Plotter
                     g.DrawString(T.idl, myfontEL, B6, (Pi(0).X + Pi(1).X) / 2, (Pi(0).Y + Pi(1).Y) / 2 + 5)
                     g.DrawString(T.idm, myfontEL, B6, (Pi(1).X + Pi(2).X) / 2, (Pi(1).Y + Pi(2).Y) / 2 + 5)
                     g.DrawString(T.idn, myfontEL, B6, (Pi(0).X + Pi(2).X) / 2, (Pi(2).Y + Pi(0).Y) / 2 + 5)
+                    MyBrushEL.Dispose() : myfontEL.Dispose() : B6.Dispose()
                 End If
             End If
 
@@ -689,6 +691,7 @@ Public Class FEM_Plotter
                     g.DrawPath(myPen2, p)
                 End If
             End If
+            myPen2.Dispose()
         End If
     End Sub
     ''' <summary>
@@ -825,14 +828,18 @@ Public Class FEM_Plotter
 
             End If
         ElseIf Math.Round(y2, 8) = Math.Round(y1, 8) Then 'horizontal line
-            ' A horizontal edge meets x = xo at height y1. This point is added without checking
-            ' that xo lies between x1 and x2.
-            checkaddonlynewXY(xi, yi, xo, y1)
+            ' A horizontal edge meets x = xo at height y1. This point is added only when xo lies
+            ' between x1 and x2.
+            If Math.Round(xo, 8) >= Math.Round(Math.Min(x1, x2), 8) And Math.Round(xo, 8) <= Math.Round(Math.Max(x1, x2), 8) Then
+                checkaddonlynewXY(xi, yi, xo, y1)
+            End If
         Else
             Dim m As Double = (y2 - y1) / (x2 - x1)
             Dim q As Double = y1 - x1 * (y2 - y1) / (x2 - x1)
             Dim yf As Double = m * xo + q
-            checkaddonlynewXY(xi, yi, xo, yf)
+            If Math.Round(xo, 8) >= Math.Round(Math.Min(x1, x2), 8) And Math.Round(xo, 8) <= Math.Round(Math.Max(x1, x2), 8) Then
+                checkaddonlynewXY(xi, yi, xo, yf)
+            End If
         End If
 
     End Sub
@@ -849,8 +856,6 @@ Public Class FEM_Plotter
             xf = x1
             yf = a * x1 + c
             If Math.Round(yf, 8) >= Math.Round(Math.Min(y1, y2), 8) And Math.Round(yf, 8) <= Math.Round(Math.Max(y1, y2), 8) Then
-                xi.Add(xf)
-                yi.Add(yf)
                 checkaddonlynewXY(xi, yi, xf, yf)
             End If
         ElseIf Math.Round(y2, 8) = Math.Round(y1, 8) And Math.Round(a, 8) = 0 Then 'horizontal line
@@ -874,7 +879,7 @@ Public Class FEM_Plotter
                 ' span.
                 xf = (q - c) / (a - m)
                 yf = a * (q - c) / (a - m) + c
-                If Math.Round(xf, 8) >= Math.Round(Math.Min(x1, x2), 8) And xf <= Math.Round(Math.Max(x1, x2), 8) Then
+                If Math.Round(xf, 8) >= Math.Round(Math.Min(x1, x2), 8) And Math.Round(xf, 8) <= Math.Round(Math.Max(x1, x2), 8) Then
                     checkaddonlynewXY(xi, yi, xf, yf)
                 End If
             End If
@@ -1248,12 +1253,15 @@ Public Class FEM_Plotter
                                   ByRef g As Graphics, ByRef MyG As GraphSetting, ByRef Xo As Integer, ByRef Yo As Integer)
         'c are the results plotted, see above
         Dim VALI As New List(Of Double)
+        Dim Xin As New List(Of Double)
+        Dim Yin As New List(Of Double)
         Dim mySig As Double
         For j As Integer = 0 To X.Count - 1
             For i As Integer = 0 To TriangleList.Count - 1
                 If TriangleList(i).active Then
-                    ' A point outside every active triangle adds nothing. VALI then no longer
-                    ' lines up index by index with X and Y, which Draw_Along_PointsSingle expects.
+                    ' A point outside every active triangle adds nothing, and it is left out of the
+                    ' coordinates passed on, so VALI lines up index by index with X and Y, which
+                    ' Draw_Along_PointsSingle expects.
                     If TriangleList(i).PointInTriangle(X(j), Y(j)) Then
                         Dim SxxR As Double
                         Dim SzzR As Double
@@ -1280,11 +1288,15 @@ Public Class FEM_Plotter
                             ' Code 4 is plotted as excess pressure plus effective vertical stress.
                             VALI.Add(pExcesR + SzzR)
                         End If
+                        Xin.Add(X(j))
+                        Yin.Add(Y(j))
                         Exit For
                     End If
                 End If
             Next
         Next
+        X = Xin
+        Y = Yin
         ' mySig is the largest absolute sampled value. With all values zero, nothing is drawn.
         mySig = -1
         For i As Integer = 0 To VALI.Count - 1
