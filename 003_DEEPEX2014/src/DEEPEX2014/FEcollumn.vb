@@ -98,13 +98,13 @@ Class FEcollumn
         Next
         For c = 0 To Supportelements.Count - 1
             If Supportelements(c).tag.ToUpper = connectiontag1.ToUpper Then
-                support1_nodeid = Supportelements(c).getNode(xf, yf).id
+                support1_nodeid = Supportelements(c).getNode(xo, yo).id
                 Exit For
             End If
         Next
         For c = 0 To Supports.Count - 1
             If Supports(c).tag.ToUpper = connectiontag2.ToUpper Then
-                support2_nodeid = Supports(c).getNode(xo, yo).id
+                support2_nodeid = Supports(c).getNode(xf, yf).id
                 Exit For
             End If
         Next
