@@ -987,7 +987,7 @@ Public Class FEgenericBeam3D
                 If Not (beamNodes.Count = ConnectionSoil.nodesBeam.Count) Then
                     MsgBox("beam element " & tag & "not connected properly.")
                 End If
-            Else
+            ElseIf beamToShellConnections.Count > 0 Then
                 If Not (beamNodes.Count = beamToShellConnections(0).nodei.Count) Then
                     MsgBox("beam element " & tag & "not connected properly.")
                 End If
