@@ -99,14 +99,14 @@ Public Class FEpressureField3D_linear
         s2 = getP(xi(1), yi(1), zi(1))
         s3 = getP(xi(2), yi(2), zi(2))
 
-        ' Three-point rule with weight 1/3 at each point; area is not applied in this method. A
-        ' uniform pressure s gives 0 at the corner nodes and s/3 at each mid-side node.
-        Feq(0) = (s1 * N1(0) + s2 * N1(1) + s3 * N1(2)) * 1.0 / 3.0
-        Feq(1) = (s1 * N2(0) + s2 * N2(1) + s3 * N2(2)) * 1.0 / 3.0
-        Feq(2) = (s1 * N3(0) + s2 * N3(1) + s3 * N3(2)) * 1.0 / 3.0
-        Feq(3) = (s1 * N4(0) + s2 * N4(1) + s3 * N4(2)) * 1.0 / 3.0
-        Feq(4) = (s1 * N5(0) + s2 * N5(1) + s3 * N5(2)) * 1.0 / 3.0
-        Feq(5) = (s1 * N6(0) + s2 * N6(1) + s3 * N6(2)) * 1.0 / 3.0
+        ' Three-point rule with weight area/3 at each point. A
+        ' uniform pressure s gives 0 at the corner nodes and s·area/3 at each mid-side node.
+        Feq(0) = (s1 * N1(0) + s2 * N1(1) + s3 * N1(2)) * area / 3.0
+        Feq(1) = (s1 * N2(0) + s2 * N2(1) + s3 * N2(2)) * area / 3.0
+        Feq(2) = (s1 * N3(0) + s2 * N3(1) + s3 * N3(2)) * area / 3.0
+        Feq(3) = (s1 * N4(0) + s2 * N4(1) + s3 * N4(2)) * area / 3.0
+        Feq(4) = (s1 * N5(0) + s2 * N5(1) + s3 * N5(2)) * area / 3.0
+        Feq(5) = (s1 * N6(0) + s2 * N6(1) + s3 * N6(2)) * area / 3.0
 
 
 
