@@ -273,7 +273,7 @@ Class FEsoilnail
     End Sub
     ''' <summary>
     ''' Interpolates element forces at distance d from the fixed end, comparing at 6 decimals. A
-    ''' bracket only matches when li(i) &lt; li(i+1); a point outside the range, or a single entry,
+    ''' bracket matches when d lies between li(i) and li(i+1) in either order; a point outside the range, or a single entry,
     ''' gives 0. Example: li = {0, 2}, Ni = {10, 20}, d = 0.5 gives 12.5.
     ''' </summary>
     Function getNfromFEM(ByRef li() As Double, ByRef Ni() As Double, ByRef xp As Double, ByRef zp As Double)
@@ -281,7 +281,7 @@ Class FEsoilnail
         For i = 0 To li.GetUpperBound(0) - 1
             If Math.Round(d, 6) = Math.Round(li(i), 6) Then
                 Return Ni(i)
-            ElseIf Math.Round(d, 6) > Math.Round(li(i), 6) And Math.Round(d, 6) < Math.Round(li(i + 1), 6) Then
+            ElseIf Math.Round(d, 6) > Math.Min(Math.Round(li(i), 6), Math.Round(li(i + 1), 6)) And Math.Round(d, 6) < Math.Max(Math.Round(li(i), 6), Math.Round(li(i + 1), 6)) Then
                 Dim dx = (d - li(i)) / (li(i + 1) - li(i)) * (Ni(i + 1) - Ni(i)) + Ni(i)
                 Return dx
             ElseIf Math.Round(d, 6) = Math.Round(li(i + 1), 6) Then
