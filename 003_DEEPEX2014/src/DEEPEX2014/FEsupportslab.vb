@@ -103,7 +103,7 @@ Friend Class FEsupportslab
         Else
             p1 = mesh.CheckIfExistingElseNewPoint(xo, yo, meshDensity, True)
         End If
-        If Math.Round(yo, 7) > Math.Round(mesh.top, 7) Then
+        If Math.Round(yf, 7) > Math.Round(mesh.top, 7) Then
             p2 = mesh.CheckIfExistingElseNewPoint(xf, mesh.top, meshDensity, True)
         Else
             p2 = mesh.CheckIfExistingElseNewPoint(xf, yf, meshDensity, True)
@@ -224,11 +224,11 @@ Friend Class FEsupportslab
         Next
     End Sub
     Public Overrides Sub createRigidcConnections(ByVal Supports As List(Of FE_Support), ByVal Supportelements As List(Of FE_support_element))
-        ' Both tags are needed. Otherwise the support node ids keep their previous values.
-        If connectiontag1 = "" Or connectiontag2 = "" Then Exit Sub
+        ' At least one tag is needed. An empty tag leaves its support node id at its previous value.
+        If connectiontag1 = "" And connectiontag2 = "" Then Exit Sub
         Dim i As Integer
         For i = 0 To Supports.Count - 1
-            If Supports(i).tag.ToUpper = connectiontag1.ToUpper Then
+            If connectiontag1 <> "" AndAlso Supports(i).tag.ToUpper = connectiontag1.ToUpper Then
                 support1_nodeid = Supports(i).getNode(xo, yo).id
                 Exit For
             End If
@@ -236,19 +236,19 @@ Friend Class FEsupportslab
         ' This search runs after the Supports search, so a match among Supportelements overrides a
         ' match there. Tags compare case-insensitively.
         For i = 0 To Supportelements.Count - 1
-            If Supportelements(i).tag.ToUpper = connectiontag1.ToUpper Then
-                support1_nodeid = Supportelements(i).getNode(xf, yf).id
+            If connectiontag1 <> "" AndAlso Supportelements(i).tag.ToUpper = connectiontag1.ToUpper Then
+                support1_nodeid = Supportelements(i).getNode(xo, yo).id
                 Exit For
             End If
         Next
         For i = 0 To Supports.Count - 1
-            If Supports(i).tag.ToUpper = connectiontag2.ToUpper Then
-                support2_nodeid = Supports(i).getNode(xo, yo).id
+            If connectiontag2 <> "" AndAlso Supports(i).tag.ToUpper = connectiontag2.ToUpper Then
+                support2_nodeid = Supports(i).getNode(xf, yf).id
                 Exit For
             End If
         Next
         For i = 0 To Supportelements.Count - 1
-            If Supportelements(i).tag.ToUpper = connectiontag2.ToUpper Then
+            If connectiontag2 <> "" AndAlso Supportelements(i).tag.ToUpper = connectiontag2.ToUpper Then
                 support2_nodeid = Supportelements(i).getNode(xf, yf).id
                 Exit For
             End If
