@@ -380,12 +380,12 @@ Public Class FEsurface3D
         'Description: point must not be in the same plane as any of the surface triangles
         'point will be inside the closed region it its line of projection has an even number of interceptions
         Dim la(2) As Double
-        ' The ray origin is the minimum corner scaled by unequal factors, so the ray is unlikely
+        ' The ray origin is offset below the minimum corner by unequal factors, so the ray is unlikely
         ' to pass exactly through mesh vertices or along edges. For example, xmin = -50, ymin =
         ' -40, zmin = -30 gives la = (-68.5, -61.2, -53.1).
-        la(0) = 1.37 * xmin
-        la(1) = 1.53 * ymin
-        la(2) = 1.77 * zmin
+        la(0) = xmin - 0.37 * Math.Abs(xmin)
+        la(1) = ymin - 0.53 * Math.Abs(ymin)
+        la(2) = zmin - 0.77 * Math.Abs(zmin)
         ' A zero bound would put that origin component at 0, so a fixed non-zero value is used
         ' instead.
         If la(0) = 0 Then
@@ -439,9 +439,9 @@ Public Class FEsurface3D
         'Description: point must not be in the same plane as any of the surface triangles
         'point will be inside the closed region it its line of projection has an even number of interceptions
         Dim la(2) As Double
-        la(0) = 1.37 * xmin
-        la(1) = 1.53 * ymin
-        la(2) = 1.77 * zmin
+        la(0) = xmin - 0.37 * Math.Abs(xmin)
+        la(1) = ymin - 0.53 * Math.Abs(ymin)
+        la(2) = zmin - 0.77 * Math.Abs(zmin)
         If la(0) = 0 Then
             la(0) = -10.23
         End If
