@@ -91,7 +91,7 @@ Public Class FEvolume3D
     ''' triangles, and an odd count means inside. A point lying on a triangle returns True.
     ''' </summary>
     Public Function pointInVolume(ByVal xp As Double, ByVal yp As Double, ByVal zp As Double)
-        Dim lab As Double() = {Me.xmin * 1.37, Me.ymin * 1.53, Me.zmin * 3.77}
+        Dim lab As Double() = {Me.xmin - Math.Abs(Me.xmin) * 0.37, Me.ymin - Math.Abs(Me.ymin) * 0.53, Me.zmin - Math.Abs(Me.zmin) * 2.77}
         If lab(0) = 0 Then lab(0) = -10.23
         If lab(1) = 0 Then lab(1) = -10.15
         If lab(2) = 0 Then lab(2) = -10.37
@@ -156,7 +156,7 @@ Public Class FEvolume3D
     ''' interior points give True.
     ''' </summary>
     Public Function pointInVolumeExcludeSurface(ByVal xp As Double, ByVal yp As Double, ByVal zp As Double)
-        Dim lab As Double() = {Me.xmin * 1.37, Me.ymin * 1.53, Me.zmin * 3.77}
+        Dim lab As Double() = {Me.xmin - Math.Abs(Me.xmin) * 0.37, Me.ymin - Math.Abs(Me.ymin) * 0.53, Me.zmin - Math.Abs(Me.zmin) * 2.77}
         If lab(0) = 0 Then lab(0) = -10.23
         If lab(1) = 0 Then lab(1) = -10.15
         If lab(2) = 0 Then lab(2) = -10.37
