@@ -74,8 +74,8 @@ Public Class FEwall
         Me.ywI = Math.Round(ywI, tolgeo)
         Me.ywF = Math.Round(ywF, tolgeo)
 
-        ' The arguments, not the rounded fields, decide isRotated and L.
-        If xwI <> xwF Then
+        ' The rounded fields decide isRotated, and the arguments decide L.
+        If Me.xwI <> Me.xwF Then
             isRotated = True
         End If
         ' These keep the wall's own span. addWallElement later widens ywI and ywF to cover the
@@ -104,6 +104,12 @@ Public Class FEwall
         HasWallElements = True
         ' y grows upward, so ywI is the top and ywF the bottom, and each added element can only
         ' widen the span.
+        If isRotated Then
+            Dim topx = (Math.Max(ywI, wallelement.Top) - ywF) * (xwF - xwI) / (ywF - ywI) + xwF
+            Dim botx = (Math.Min(ywF, wallelement.Bottom) - ywF) * (xwF - xwI) / (ywF - ywI) + xwF
+            xwI = topx
+            xwF = botx
+        End If
         ywI = Math.Max(ywI, wallelement.Top)
         ywF = Math.Min(ywF, wallelement.Bottom)
         If isRotated = False Then
@@ -895,7 +901,7 @@ Public Class FEwall
                     If BaseWallNodes(i - 1).y >= y_s And BaseWallNodes(i).y >= y_s Then
                         Dim qyi = rho_go * (y_w - BaseWallNodes(i - 1).y)
                         Dim qyj = rho_go * (y_w - BaseWallNodes(i).y)
-                        outputfile.WriteLine("trapezoidload " & Elements(i - 1).eleid & " " & qyi & " " & qyj & " " & 0 & " " & 0)
+                        outputfile.WriteLine("trapezoidload " & Elements(i - 1).eleid & " " & -(qyi) & " " & -(qyj) & " " & 0 & " " & 0)
                     End If
                 End If
             Next
@@ -911,7 +917,7 @@ Public Class FEwall
                         If wallelements(j).wallNodes(i - 1).y >= y_s And wallelements(j).wallNodes(i).y >= y_s Then
                             Dim qyi = rho_go * (y_w - wallelements(j).wallNodes(i - 1).y)
                             Dim qyj = rho_go * (y_w - wallelements(j).wallNodes(i).y)
-                            outputfile.WriteLine("trapezoidload " & wallelements(j).Elements(i - 1).eleid & " " & qyi & " " & qyj & " " & 0 & " " & 0)
+                            outputfile.WriteLine("trapezoidload " & wallelements(j).Elements(i - 1).eleid & " " & -(qyi) & " " & -(qyj) & " " & 0 & " " & 0)
                         End If
                     End If
                 Next
@@ -1150,15 +1156,22 @@ Public Class FEwall
             Next
         End If
 
-        ' Contact element lines are read without being stored, so that the wall-element and
-        ' footing blocks start at the right line.
+        ' Footing beam lines come next, as record writes them after the wall's beams; they are
+        ' consumed only to keep the reader aligned.
+        If hasbasefooting Then
+            For i As Integer = 0 To BaseFootingElements.Count - 1
+                valuesread = sr.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
+            Next
+        End If
+        ' Contact element lines are read without being stored, so that the wall-element block
+        ' starts at the right line.
         If Not RigidInterface Then
             For i As Integer = 0 To contactElementsLeft.Count - 1
                 valuesread = sr.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
                 If valuesread(1) <> "deactivate" Then
                 End If
             Next
-            For i As Integer = 0 To contactElementsLeft.Count - 1
+            For i As Integer = 0 To contactElementsRight.Count - 1
                 valuesread = sr.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
                 If valuesread(1) <> "deactivate" Then
                 End If
@@ -1185,12 +1198,6 @@ Public Class FEwall
                 Dim myWall As MOD_Walls.Wall = Project3D.WallSections(DS.WallElements(LocalWallIndex).WallProperty(0))
 
                 wallelements(i).importstress(DS.WallElements(LocalWallIndex), sr, stg, myWall.S)
-            Next
-        End If
-        ' Footing beam lines are consumed only to keep the reader aligned.
-        If hasbasefooting Then
-            For i As Integer = 0 To BaseFootingElements.Count - 1
-                valuesread = sr.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
             Next
         End If
     End Sub
