@@ -207,8 +207,8 @@ Public Class FRM_3DFEM
                 Project3D.systematic3d.render3DFEMmesh(MyN)
             Case 2
                 If Project3D.systematic3d.IsCalculated(MyN) Then
-                    Project3D.systematic3d.update3DFEMmesh(MyN)
                     Project3D.systematic3d.readResults(MyN)
+                    Project3D.systematic3d.update3DFEMpost(MyN)
                     Project3D.systematic3d.render3DFEMpost(MyN)
                     render2Dcomponents(g, MyN, colorBar, Arial14)
                 Else
@@ -677,6 +677,7 @@ Public Class FRM_3DFEM
         bitmap.RotateFlip(RotateFlipType.RotateNoneFlipY)
         ' Save the Bitmap to a file
         bitmap.Save(fileName, Imaging.ImageFormat.Png)
+        bitmap.Dispose()
     End Sub
 
     Private Sub BTN_slabResults_Click(sender As Object, e As EventArgs) Handles BTN_slabResults.Click
