@@ -106,7 +106,7 @@ Public Class FRM_3DPerimeters
                         ' exactly. If the index is out of range, node 0 is shown instead.
                         DGR.Item(0, A).Value = "F: " & P3.NODES(WP.N1(A)).Name
                     Catch ex As Exception
-                        DGR.Item(0, A).Value = "V: " & P3.NODES(0).Name
+                        DGR.Item(0, A).Value = "F: " & P3.NODES(0).Name
                     End Try
 
                 Else
