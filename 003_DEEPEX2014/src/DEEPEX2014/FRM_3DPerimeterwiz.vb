@@ -136,7 +136,7 @@ Public Class FRM_3DPerimeterWiz
                     vN(C).Y = D(1, I).Value
                     vN(C).Z = D(2, I).Value
                 Catch EX As Exception
-
+                    C -= 1
                 End Try
             End If
         Next
