@@ -617,7 +617,7 @@ Partial Public Class FRM_3DStruts
                 GRB_Mult.Enabled = True
             Else
                 GRB_Mult.Enabled = False
-                STR3D(index).GenMultiple = False
+                If index >= 0 Then STR3D(index).GenMultiple = False
                 CHK_GenMult.Checked = False
             End If
 
