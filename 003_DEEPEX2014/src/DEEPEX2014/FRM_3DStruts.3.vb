@@ -24,7 +24,7 @@ Partial Public Class FRM_3DStruts
             CBX_GNode1.SelectedIndex = N1
         Catch ex As Exception
             CBX_GNode1.SelectedIndex = 0
-            STR3D(i).N1 = 0
+            If i >= 0 Then STR3D(i).N1 = 0
         End Try
         CBX_WS1.Enabled = False
         CBX_WS1_N.Enabled = False
@@ -64,7 +64,7 @@ Partial Public Class FRM_3DStruts
                 ' back to the strut and do not flag HasChanged.
                 IsUpdating = True
                 Dim w As Integer
-                w = STR3D(i).N1
+                w = STR3D(i).N2
                 Select Case w
                     Case n1 : CBX_WS2_N.SelectedIndex = 0
                     Case n2 : CBX_WS2_N.SelectedIndex = 1
@@ -108,7 +108,7 @@ Partial Public Class FRM_3DStruts
         Else
 
             GRB_Mult.Enabled = False     ' non si puo pensare di duplicare i puntoni lungo il walign se non si usano le staffe su piu punti ( devo poter dare 2 coefficients  
-            STR3D(i).GenMultiple = False
+            If i >= 0 Then STR3D(i).GenMultiple = False
             CHK_GenMult.Checked = False
         End If
 
@@ -199,6 +199,7 @@ Partial Public Class FRM_3DStruts
 
             i1 = CBX_GNode1.SelectedIndex
             i1 = Math.Max(i1, 0)
+            S.N1 = i1
 
         Else
             S.UseWaleN1 = True
@@ -213,7 +214,8 @@ Partial Public Class FRM_3DStruts
         If RB_GenNode2.Checked Then
             S.UseWaleN2 = False
             i2 = CBX_GNode2.SelectedIndex
-            i2 = Math.Max(i1, 0)
+            i2 = Math.Max(i2, 0)
+            S.N2 = i2
 
         Else
             S.UseWaleN2 = True
