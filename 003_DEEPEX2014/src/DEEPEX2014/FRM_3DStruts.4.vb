@@ -360,6 +360,7 @@ Partial Public Class FRM_3DStruts
             STR3D(SelInd).AttachedStartPlateTag = Project3D.BearingPlates(STI).TAG
 
         End If
+        If IsUpdating = False Then HasChanged(SelInd) = True
 
     End Sub
 
@@ -700,6 +701,7 @@ Partial Public Class FRM_3DStruts
             Dim WLI As Integer
 
             ind = LST_Struts.SelectedIndex
+            WLI = STR3D(ind).WL1_Index
 
             STR3D(ind).WL1_Index = WLI
 
