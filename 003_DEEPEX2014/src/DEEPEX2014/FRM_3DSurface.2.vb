@@ -57,10 +57,10 @@ Partial Public Class FRM_3DSurface
         If IsGroundSurface = False Then
             ' Surfaces options for stages topography
             GeneralType = 2
-            For Each XX As Surface3D In L
+            For Each XX As Surface3D In If(L, New List(Of Surface3D))
                 XX.Type = enumS3_Type.Stage_Temp
             Next
-            If L.Count > 0 Then
+            If L IsNot Nothing AndAlso L.Count > 0 Then
                 L(0).Type = enumS3_Type.Natural_Topography
             End If
             CBX_TYPE.Enabled = False
@@ -70,7 +70,7 @@ Partial Public Class FRM_3DSurface
 
         NstagesMAX = nMaxS
 
-        Dim I2 As Integer
+        Dim I2 As Integer = -1
         If L IsNot Nothing Then
             I2 = L.Count - 1
         End If
@@ -96,9 +96,9 @@ Partial Public Class FRM_3DSurface
                     S3D.Add(New Surface3D)
                     L(I).Copy(L(I), S3D(I))
 
-                    ' A blank name becomes "S" plus the index, e.g. "S2", in the caller's list.
-                    If L(I).Name = "" Then L(I).Name = "S" & I
-                    LST.Items.Add(L(I).Name)
+                    ' A blank name becomes "S" plus the index, e.g. "S2", in the working copy.
+                    If S3D(I).Name = "" Then S3D(I).Name = "S" & I
+                    LST.Items.Add(S3D(I).Name)
                 Catch ex As Exception
                     MsgBox(ex.ToString(), MsgBoxStyle.OkOnly, MyProgName & ": ERROR COPYING Surfaces 3D to temporary")
                 End Try
