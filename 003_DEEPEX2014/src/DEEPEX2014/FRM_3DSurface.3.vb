@@ -102,7 +102,7 @@ Partial Public Class FRM_3DSurface
       nSel = LST.SelectedIndex
       If Not nSel < 0 Then
         Dim nPer As Integer = CBX_Perimeter.SelectedIndex
-        If nPer < 0 Then nSel = 0
+        If nPer < 0 Then nPer = 0
         S3D(nSel).iPER = nPer
         S3D(nSel).PerimeterTag = Project3D.Perimeters3D(nPer).TAG
       End If
@@ -351,7 +351,7 @@ Partial Public Class FRM_3DSurface
     Dim D As New TopoStageCollection
     D.MyStage = Project3D.StageNumber
     S3D(nsel).StageTopo.Add(D)
-    LST_STAGE_TOPO.Items.Add("Stage 0")
+    LST_STAGE_TOPO.Items.Add("Stage " & CStr(D.MyStage))
     ' Selecting the new entry raises the stage-list selection handler, which shows its options.
     LST_STAGE_TOPO.SelectedIndex = LST_STAGE_TOPO.Items.Count - 1
   End Sub
@@ -363,9 +363,9 @@ Partial Public Class FRM_3DSurface
     If nStageSel < 0 Then Exit Sub
     S3D(nsel).StageTopo.RemoveAt(nStageSel)
     LST_STAGE_TOPO.Items.RemoveAt(nStageSel)
-    ' Deleting the first entry sets the index to -1, which hides the options and disables the
-    ' stage list.
-    LST_STAGE_TOPO.SelectedIndex = nStageSel - 1
+    ' Selects the previous entry, or the first one when the first was deleted. Only an empty list
+    ' gets -1, which hides the options and disables the stage list.
+    LST_STAGE_TOPO.SelectedIndex = Math.Min(Math.Max(nStageSel - 1, 0), LST_STAGE_TOPO.Items.Count - 1)
   End Sub
 
   Private Sub LST_STAGE_TOPO_SelectedIndexChanged(sender As Object, e As EventArgs) Handles LST_STAGE_TOPO.SelectedIndexChanged
@@ -430,6 +430,7 @@ Partial Public Class FRM_3DSurface
     If nStageSel < 0 Then Exit Sub
     Dim i As Integer = e.RowIndex
     If DGV_STAGE_TOPO.Rows(i).IsNewRow Then Exit Sub
+    Try
     Select Case e.ColumnIndex
       Case 0
         S3D(nsel).StageTopo(nStageSel).TopoPoints.Points(i).X = DGV_STAGE_TOPO.Item(0, i).Value
@@ -438,6 +439,8 @@ Partial Public Class FRM_3DSurface
       Case 2
         S3D(nsel).StageTopo(nStageSel).TopoPoints.Points(i).Z = DGV_STAGE_TOPO.Item(2, i).Value
     End Select
+    Catch ex As Exception
+    End Try
   End Sub
 
   Private Sub DVG_STAGE_TOPO_ROW_DELETED(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DGV_STAGE_TOPO.UserDeletingRow
@@ -516,7 +519,7 @@ Partial Public Class FRM_3DSurface
     ' the row the user just started is one index above it.
     Dim n As Integer = e.Row.Index - 1
     UpdateDGV_TopoRow(p, n, DGV_TOPO)
-    OriginalSurfaceIsChanged = True
+    SetOriginalChanged()
   End Sub
 
 
@@ -528,7 +531,7 @@ Partial Public Class FRM_3DSurface
     ' UserDeletingRow runs before the grid removes the row, so e.Row.Index still matches the
     ' point's position in Points. This holds only while grid rows mirror Points one to one.
     S3D(nsel).TopoPoints.Points.RemoveAt(e.Row.Index)
-    OriginalSurfaceIsChanged = True
+    SetOriginalChanged()
 
 
   End Sub
@@ -562,11 +565,11 @@ Partial Public Class FRM_3DSurface
         Case 0
           ' The change flag is set only when the value really differs, so leaving an unchanged
           ' cell does not mark the original surface as edited.
-          If Not V = S3D(nsel).TopoPoints.Points(i).x Then S3D(nsel).TopoPoints.Points(i).x = V : OriginalSurfaceIsChanged = True
+          If Not V = S3D(nsel).TopoPoints.Points(i).x Then S3D(nsel).TopoPoints.Points(i).x = V : SetOriginalChanged()
         Case 1
-          If Not V = S3D(nsel).TopoPoints.Points(i).y Then S3D(nsel).TopoPoints.Points(i).y = V : OriginalSurfaceIsChanged = True
+          If Not V = S3D(nsel).TopoPoints.Points(i).y Then S3D(nsel).TopoPoints.Points(i).y = V : SetOriginalChanged()
         Case 2
-          If Not V = S3D(nsel).TopoPoints.Points(i).z Then S3D(nsel).TopoPoints.Points(i).z = V : OriginalSurfaceIsChanged = True
+          If Not V = S3D(nsel).TopoPoints.Points(i).z Then S3D(nsel).TopoPoints.Points(i).z = V : SetOriginalChanged()
       End Select
     Catch ex As Exception
     End Try
