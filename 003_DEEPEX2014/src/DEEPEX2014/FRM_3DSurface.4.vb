@@ -30,7 +30,6 @@ Partial Public Class FRM_3DSurface
         If Double.TryParse(frmx.getValue, inputValue) AndAlso inputValue > 0 Then sX = inputValue
 
         Dim indx As Integer = LST.SelectedIndex
-        If indx = 0 Then OriginalSurfaceIsChanged = True
         Dim miny As Double = -100
         Dim maxY As Double = 100
 
@@ -86,6 +85,7 @@ Partial Public Class FRM_3DSurface
 
 
     Private Sub BTN_APPLY_Z_TO_ALL_Click(sender As Object, e As EventArgs) Handles BTN_APPLY_Z_TO_ALL.Click
+        If DGR_ACT.CurrentRow Is Nothing Then Exit Sub
         Dim iRow As Integer = DGR_ACT.CurrentRow.Index
         If iRow < 0 Then Exit Sub
 
