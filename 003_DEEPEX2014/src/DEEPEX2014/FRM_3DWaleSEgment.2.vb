@@ -182,6 +182,15 @@ Partial Public Class FRM_3DWaleSegment
             GetBracingLineOptions(WLS, B3LIST)
 
             WLS.CopyTo(WaleSeg, True, Project3D)
+            If Me.CHK_ApplyOffsetToAll.Checked = True Then
+                Dim idx_wp As Integer = WLS.WP_Index
+                For i = 0 To Project3D.WaleSegments.Count - 1
+                    If Project3D.WaleSegments.Item(i).WP_Index = idx_wp Then
+                        Project3D.WaleSegments.Item(i).OffsetFromWallType = Me.CBX_OffsetTypeFromWall.SelectedIndex
+                        Project3D.WaleSegments.Item(i).OffsetFromWall = TXT_OffsetWall.Text
+                    End If
+                Next
+            End If
             ' Brackets and connections are only regenerated for segments that have an index in the
             ' project list.
             If (WaleSegIndx >= 0) Then
@@ -257,6 +266,7 @@ Partial Public Class FRM_3DWaleSegment
                 Next
                 BTN_EDIT_HYD.Visible = False
             Case 3
+                BTN_EDIT_HYD.Visible = False
                 Try
                     CBX_WalerSection.Items.Clear()
                     Dim j As Integer
