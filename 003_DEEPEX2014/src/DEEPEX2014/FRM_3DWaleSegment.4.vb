@@ -32,6 +32,7 @@ Partial Public Class FRM_3DWaleSegment
         End If
         Dim istart As Integer = LST.SelectedIndex
         WLS.LoadingPatterns.RemoveAt(istart)
+        LST.Items.RemoveAt(istart)
     End Sub
 
     Private Sub CBX_VerticalSpacingOpt_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CBX_VerticalSpacingOpt.SelectedIndexChanged
