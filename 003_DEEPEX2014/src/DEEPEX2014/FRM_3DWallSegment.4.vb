@@ -119,6 +119,7 @@ Partial Public Class FRM_3dWallSegment
 
         ' An empty entry cancels without changing any loads.
         If Frm.getValue <> "" Then
+            If Not IsNumeric(Frm.getValue) Then Return
             T = CDbl(Frm.getValue)
         Else
             Return
@@ -134,8 +135,9 @@ Partial Public Class FRM_3dWallSegment
         Next
 
         ' Thrust per unit area is the total thrust spread over the summed elevation area of all
-        ' cuts, e.g. 3300 over a total of 10 gives 330 on every cut. A total area of zero makes
-        ' this infinite.
+        ' cuts, e.g. 3300 over a total of 10 gives 330 on every cut. A total area of zero
+        ' generates no loads.
+        If Arr = 0 Then Return
         Arr = Math.Round(T / Arr, Project3D.GeneralInfo.RoundF + 2)
 
         Dim sF As New List(Of String)
