@@ -148,7 +148,20 @@ Public Class FRM_3D_PressureOptions
         End If
     End Sub
 
+    Private Function AllFieldsNumeric() As Boolean
+        For Each C As Control In New Control() {TXT_AutoKa_Dxi, TXT_AutoKa_DXtol, TXT_AutoKa_Np, TXT_AutoKa_XmaxM, TXT_AUTOKa_Xmin_M, TXT_AutoKa_DZ,
+                                                TXT_AutoKp_Dxi, TXT_AutoKp_DXtol, TXT_AutoKp_Np, TXT_AutoKp_XmaxM, TXT_AUTOKp_Xmin_M, TXT_AutoKp_DZ,
+                                                TXT_Width3D_ACT, TXT_RC_SideACT, TXT_3DACT_HP, TXT_Width3D_PAS, TXT_RC_SidePAS, TXT_3DPAS_HP}
+            If Not IsNumeric(C.Text) Then Return False
+        Next
+        Return True
+    End Function
+
     Private Sub BTNOk_Click(sender As Object, e As EventArgs) Handles BTNOk.Click
+        If Not AllFieldsNumeric() Then
+            MsgBox("Please enter a number in every numeric field.")
+            Return
+        End If
         Me.GetVals = -1
         Me.Hide()
     End Sub
