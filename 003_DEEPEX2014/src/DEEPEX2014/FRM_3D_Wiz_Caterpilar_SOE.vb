@@ -132,7 +132,7 @@ Public Class FRM_3D_Wiz_Caterpilar_SOE
         ' The water default below reads DesignSections(0), so at least one design section must
         ' exist.
         For i = 0 To Project3D.DesignSections.GetUpperBound(0)
-            CBX_DS.Items.Add("i: " & Project3D.DesignSections(i).Name)
+            CBX_DS.Items.Add(i & ": " & Project3D.DesignSections(i).Name)
         Next
 
 
@@ -461,7 +461,7 @@ Public Class FRM_3D_Wiz_Caterpilar_SOE
 
     End Sub
     ''' <summary>
-    ''' For a row the user adds, the depth is 2 more than the depth read from row n, and Hexc is
+    ''' For a row the user adds, the depth is 2 more than the depth read from the row before it, and Hexc is
     ''' that depth plus h2B. For example, 26 gives 28 and 34 when h2B = 6.
     ''' </summary>
     Private Sub DGR_AddRow(sender As Object, e As DataGridViewRowEventArgs) Handles DGR.UserAddedRow
@@ -491,10 +491,10 @@ Public Class FRM_3D_Wiz_Caterpilar_SOE
                 D = D + scaleDH
                 H = H + scaleDH
             Else
-                D = DGR.Item(0, n).Value + 2
+                D = DGR.Item(0, Math.Max(n - 2, 0)).Value + 2
                 H = D + CDbl(TXT_h2B.Text)
             End If
-            n = n + 1
+            n = n - 1
             Update_DGR_Row(D, H, n)
         Catch ex As Exception
 
@@ -541,8 +541,12 @@ ByVal n As Integer)
             'NOTE: THERE IS A SUB IN PROGRAM SETTINGS. STRONGLY RECOMMEND
             'THAT THIS IS CONSOLIDATED INTO A SINGLE CODE APPROACH....
             If GridsAreUpdatingB Then Exit Sub
+            col = e.ColumnIndex
+            row = e.RowIndex
+            If DGR.Rows(row).IsNewRow Then Exit Sub
 
-            v = sender.Item(col, row).Value.ToString
+            ' The typed text, not yet in the cell, is what is checked.
+            v = CStr(e.FormattedValue)
 
             Select Case col
 
@@ -551,7 +555,7 @@ ByVal n As Integer)
                 Try
                     dbl = CDbl(v)
                 Catch ex As Exception
-                    v = 2
+                    e.Cancel = True
                     Exit Select
                 End Try
 
@@ -569,7 +573,7 @@ ByVal n As Integer)
                 Try
                     dbl = CDbl(v)
                 Catch ex As Exception
-                    DGR.Item(col, row).Value = 2
+                    e.Cancel = True
                     Exit Select
                 End Try
                 If dbl < minVal Then
@@ -582,7 +586,7 @@ ByVal n As Integer)
                 Try
                     dbl = CDbl(v)
                 Catch ex As Exception
-                    DGR.Item(col, row).Value = 2
+                    e.Cancel = True
                     Exit Select
                 End Try
 
@@ -641,7 +645,7 @@ ByVal n As Integer)
                 dbl = dbl + h2b
                 DGR.Item(1, row).Value = dbl
                 'UPDATE ELEV COLUMN
-                dbl = CDbl(v)
+                dbl = Math.Abs(CDbl(v))
                 DGR.Item(2, row).Value = CDbl(TXT_Z.Text) - dbl
 
             Case 1
