@@ -298,7 +298,7 @@ Public Class FRM_3Dslabs
 
         LST_Allign.SelectedIndex = S.Allign
 
-        CBX_Index.SelectedIndex = S.SL_Index
+        If S.SL_Index < CBX_Index.Items.Count Then CBX_Index.SelectedIndex = S.SL_Index
         CBX_DS.SelectedIndex = S.DS_Index
 
         Dim i, m As Integer
@@ -416,6 +416,8 @@ Public Class FRM_3Dslabs
         Dim ln As String
 
         Dim m = DS.Supports.Count - 1
+
+        CBX_SUP.Items.Clear()
 
         If m >= 0 Then
 
@@ -667,19 +669,19 @@ Public Class FRM_3Dslabs
 
                     If m >= 0 Then
 
-                        If S3D(sp).SUR_Index > m Then
+                        If S3D(sp).SP_Index > m Then
 
-                            S3D(sp).SUR_Index = 0
+                            S3D(sp).SP_Index = 0
 
                             CBX_SUP.SelectedIndex = 0
 
                         Else
 
-                            CBX_SUP.SelectedIndex = S3D(sp).SUR_Index
+                            CBX_SUP.SelectedIndex = S3D(sp).SP_Index
 
                         End If
 
-                        CBX_SUP.Enabled = False
+                        CBX_SUP.Enabled = True
 
                     Else
 
@@ -715,9 +717,9 @@ Public Class FRM_3Dslabs
 
             If i >= 0 Then
 
-                k = CBX_SUP.SelectedIndex
+                k = CBX_SUR.SelectedIndex
 
-                If CBX_SUP.Enabled = True Then
+                If CBX_SUR.Enabled = True Then
 
                     S3D(i).SUR_Index = k
 
@@ -1322,7 +1324,7 @@ Public Class FRM_3Dslabs
 
             With S3D(i)
 
-                j = DGV_CUTS.CurrentRow.Index
+                j = e.Row.Index
 
                 .Cuts.RemoveAt(j)
 
@@ -1496,7 +1498,7 @@ Public Class FRM_3Dslabs
 
         Try
 
-            Dim j = DGV_AreaLoads.CurrentRow.Index
+            Dim j = e.Row.Index
             Dim i = LST.SelectedIndex
 
             Dim p As Slab3D = S3D(i)
