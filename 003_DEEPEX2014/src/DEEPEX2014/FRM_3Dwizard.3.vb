@@ -68,9 +68,9 @@ Partial Public Class FRM_3Dwizard
 
         'Select the first item in CBX_MODEL3D 
         CBX_3DMODEL.SelectedIndex = 0
-        ' This overrides the iWall selection made above, so the dialog always opens on the first
-        ' wall.
-        CBX_WI.SelectedIndex = 0
+        ' The iWall selection is applied again after the model type is set, so the dialog opens on
+        ' the requested wall.
+        CBX_WI.SelectedIndex = iWall
 
         'Change Labels from Meters to database units
 
@@ -266,6 +266,7 @@ Partial Public Class FRM_3Dwizard
                             sNewPerim = New Perimeter3D(True)
                             sNewPerim.Name = "Excavation perimeter " & PerInd
 
+                            P3.Perimeters3D = New List(Of Perimeter3D)
                             P3.Perimeters3D.Add(sNewPerim)
                             nPER = PerInd
                             GenerateNewPerimeterSetB = True
