@@ -329,8 +329,6 @@ Partial Public Class FRM_3dWallSegment
         W.L2 = TXT_L2.Text
         W.UserInterface = TXT_Rinter.Text
         W.OverrideInterface = CHK_UserInterface.Checked
-        W.FEMConnectStart.TYPE = CBX_CON_StartFIX.SelectedIndex
-        W.FEMConnectEND.TYPE = CBX_CON_EndFIX.SelectedIndex
         W.SEGS.Clear()
         For Each SEGi As WallElement3D In WS0.SEGS
             W.SEGS.Add(SEGi.Clone(True))
@@ -341,6 +339,8 @@ Partial Public Class FRM_3dWallSegment
         W.FEM_MODEL_APPROACH = CBX_FEM_MODEL_APPROACH.SelectedIndex
         W.FEMConnectEND = WS0.FEMConnectEND.clone
         W.FEMConnectStart = WS0.FEMConnectStart.clone
+        W.FEMConnectStart.TYPE = CBX_CON_StartFIX.SelectedIndex
+        W.FEMConnectEND.TYPE = CBX_CON_EndFIX.SelectedIndex
         W.IgnoreLagging = CHK_IgnoreLagging.Checked
         ' Runs last because it depends on DoNotLinkToDesignSection, DSindex and WallIndex set
         ' above.
@@ -350,12 +350,14 @@ Partial Public Class FRM_3dWallSegment
         If w.DoNotLinkToDesignSection = False Then
             If CHK_RefreshWallLengths.Checked Then
                 If CHK_ApplyToAllWallSegs.Checked Then
-                    ' Sets L1 and L2 of every segment from its design section, whatever that
-                    ' segment's own link flag or element count.
+                    ' Sets L1 and L2 of every linked segment without wall elements from its
+                    ' design section.
                     For Each WPi As WallSegment In WP.SEGS
-                        Dim wsecLen As Double = Project3D.DesignSections(WPi.DSindex).MyWall(WPi.WallIndex).L
-                        WPi.L1 = wsecLen
-                        WPi.L2 = wsecLen
+                        If WPi.DoNotLinkToDesignSection = False AndAlso WPi.SEGS.Count = 0 Then
+                            Dim wsecLen As Double = Project3D.DesignSections(WPi.DSindex).MyWall(WPi.WallIndex).L
+                            WPi.L1 = wsecLen
+                            WPi.L2 = wsecLen
+                        End If
                     Next
                 Else
                     ' A segment with wall elements keeps its lengths.
@@ -463,6 +465,12 @@ Partial Public Class FRM_3dWallSegment
 
         Catch ex As Exception
 
+        Finally
+            Gr.Dispose()
+            UserPen.Dispose()
+            XS.Dispose()
+            S.Dispose()
+            M.Dispose()
         End Try
 
     End Sub
