@@ -206,7 +206,7 @@ Namespace DEEPEX2014
 #Enable Warning IDE0060 ' Χρησιμοποιήστε την ορολογία '_'-designated στα ευαίσθητα σημεία
 
 
-            Dim IndexRow As Integer = Me.DGVB.CurrentRow.Index
+            Dim IndexRow As Integer = If(Me.DGVB.CurrentRow Is Nothing, -1, Me.DGVB.CurrentRow.Index)
 
             Dim MaxNumberOfStages As Integer = GEN3D_MaxNoOfStages(Project3D, False)
 
@@ -233,7 +233,7 @@ Namespace DEEPEX2014
 #Enable Warning IDE0060 ' Χρησιμοποιήστε την ορολογία '_'-designated στα ευαίσθητα σημεία
 
 
-            Dim IndexRow As Integer = Me.DGVB.CurrentRow.Index
+            Dim IndexRow As Integer = If(Me.DGVB.CurrentRow Is Nothing, -1, Me.DGVB.CurrentRow.Index)
 
             Dim MaxNumberOfStages As Integer = GEN3D_MaxNoOfStages(Project3D, False)
 
@@ -271,7 +271,7 @@ Namespace DEEPEX2014
 #Enable Warning IDE0060 ' Χρησιμοποιήστε την ορολογία '_'-designated στα ευαίσθητα σημεία
 
 
-            Dim IndexRow As Integer = Me.DGVB.CurrentRow.Index
+            Dim IndexRow As Integer = If(Me.DGVB.CurrentRow Is Nothing, -1, Me.DGVB.CurrentRow.Index)
 
             Dim MaxNumberOfStages As Integer = GEN3D_MaxNoOfStages(Project3D, False)
 
@@ -306,7 +306,7 @@ Namespace DEEPEX2014
 #Enable Warning IDE0060 ' Χρησιμοποιήστε την ορολογία '_'-designated στα ευαίσθητα σημεία
 
 
-            Dim IndexRow As Integer = Me.DGVB.CurrentRow.Index
+            Dim IndexRow As Integer = If(Me.DGVB.CurrentRow Is Nothing, -1, Me.DGVB.CurrentRow.Index)
 
             Dim MaxNumberOfStages As Integer = GEN3D_MaxNoOfStages(Project3D, False)
 
@@ -618,7 +618,7 @@ Namespace DEEPEX2014
 #Enable Warning IDE0060 ' Χρησιμοποιήστε την ορολογία '_'-designated στα ευαίσθητα σημεία
             Try
 
-                Dim iRow As Integer = Me.DGV_AreaLoads.CurrentRow.Index
+                Dim iRow As Integer = e.Row.Index
                 Me.WS0.MyAreaLoads.RemoveAt(iRow)
             Catch ex As Exception
 
@@ -683,9 +683,9 @@ Namespace DEEPEX2014
         Private Sub DVG_CUTS_UserDeletingRow(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DGV_CUTS.UserDeletingRow
 #Enable Warning IDE0060 ' Χρησιμοποιήστε την ορολογία '_'-designated στα ευαίσθητα σημεία
             Try
-                ' Uses the current row as the index into WS0.Cuts. This relies on the grid rows
+                ' Uses the deleted row as the index into WS0.Cuts. This relies on the grid rows
                 ' matching the cut order.
-                Dim iRow As Integer = DGV_CUTS.CurrentRow.Index
+                Dim iRow As Integer = e.Row.Index
                 WS0.Cuts.RemoveAt(iRow)
             Catch ex As Exception
 
