@@ -359,7 +359,7 @@ Public Class FRM_AnchorDataBase
         TB.Syy = TB.Sxx
         TB.Zyy = TB.Zxx
         TB.tw = TB.tP
-        TB.tf = TB.tf
+        TB.tf = TB.tP
         TB.bf = TB.D
         ' Radius of gyration sqrt(I / A); with Anet of 0 this gives Infinity or NaN rather than an
         ' exception.
@@ -380,6 +380,7 @@ Public Class FRM_AnchorDataBase
         Dim answ = MsgBox(S1, MsgBoxStyle.YesNo, "Warning: Select design strength")
         If answ = MsgBoxResult.Yes Then
             TB.Fmax = Tult
+            TB.Fall = Math.Round(Project3D.Tiebacks(0).AllSTR * TB.Fmax, Project3D.GeneralInfo.RoundF)
             Fu = Fult
         Else
             TB.Fmax = Tyield
