@@ -145,6 +145,12 @@ Public Class FRM_ArchingOptions
         PAN_ApplyToStages.Enabled = RB_Apply_FromStageToStage.Checked
     End Sub
     Private Sub BTNOk_Click(sender As Object, e As EventArgs) Handles BTNOk.Click
+        For Each T As Control In New Control() {TXT_KaReduce, TXT_X2, TXT_y3, TXT_Dfactor, TXT_ArchingRatioBetweenSupports}
+            If Not IsNumeric(T.Text) Then
+                T.Focus()
+                Exit Sub
+            End If
+        Next
         GetVals = True
         Me.Hide()
     End Sub
