@@ -49,6 +49,8 @@ Public Class FRM_AreaLoad
 
         L.Direction = CBX_direction.SelectedIndex
 
+        If L.Load.Count = 0 Then L.Load.Add(New MOD_AreaLoad.StageAreaLoadParameters)
+
         Try
             L.Load(0).q = CType(TXT_q.Text, Double)
         Catch ex As Exception
@@ -62,7 +64,7 @@ Public Class FRM_AreaLoad
         ' Same-load mode gives every stage the one pressure from TXT_q, but only stage MyN takes
         ' its active flag from CHK_IsActive.
         If L.IsSameAllStages Then
-            L.Load(0).q = CType(TXT_q.Text, Double)
+            Dim sameQ As Double = L.Load(0).q
             'add items to L.Load list upto N if list size is to small
             Dim maxS As Integer
             ' The list grows to index MyN by cloning its last entry. For example, with Count 3 and
@@ -79,7 +81,7 @@ Public Class FRM_AreaLoad
             ' After the growth, Count - 1 is at least MyN, so this sets stage MyN.
             L.Load(Math.Min(MyN, L.Load.Count - 1)).IsActive = CHK_IsActive.Checked
             For no As Integer = 0 To L.Load.Count - 1
-                L.Load(no).q = CType(TXT_q.Text, Double)
+                L.Load(no).q = sameQ
             Next
         Else
             ' Per-stage mode rebuilds the list from the grid, with row i as stage i. A checked
