@@ -324,6 +324,9 @@ Public Class FRM_AreaSurcharge
                     Utemp(iStage).X(i) = DGR.Item(0, i).Value
                     Utemp(iStage).Y(i) = DGR.Item(1, i).Value
                 Next
+            Else
+                ReDim Utemp(iStage).X(-1)
+                ReDim Utemp(iStage).Y(-1)
             End If
         Catch ex As Exception
             Try
@@ -363,7 +366,7 @@ Public Class FRM_AreaSurcharge
                         Utemp(io).qZ(i) = W
                     Next
                 Else
-                    ReDim Utemp(io).IsActive(0)
+                    ReDim Utemp(io).IsActive(-1), Utemp(io).Z(-1), Utemp(io).qZ(-1)
                 End If
             Catch ex As Exception
             End Try
@@ -410,7 +413,7 @@ Public Class FRM_AreaSurcharge
         Clr.ShowDialog()
         ' A cancelled dialog returns the colour it was opened with, so the colour stays unchanged.
         BTNColor.BackColor = Clr.Color
-        Utemp(nSurface).MyColor = BTNColor.BackColor
+        If nSurface >= 0 Then Utemp(nSurface).MyColor = BTNColor.BackColor
     End Sub
     Private Sub InitFormLocale()
         MOD_Localization.InitFormLocale(Me)
@@ -481,7 +484,7 @@ Public Class FRM_AreaSurcharge
         Dim nSurface As Integer
         nSurface = LST.SelectedIndex
         ' Stored on Click, unlike IsPerm, which is stored only when its checkbox is validated.
-        Utemp(nSurface).LoadIsGlobalOnly = CHK_LoadIsGlobal.Checked
+        If nSurface >= 0 Then Utemp(nSurface).LoadIsGlobalOnly = CHK_LoadIsGlobal.Checked
     End Sub
 
 End Class
