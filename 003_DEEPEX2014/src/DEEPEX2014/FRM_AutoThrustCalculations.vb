@@ -281,12 +281,36 @@ Public Class FRM_AutoThrustCalculations
                 CBX_SearchAlgo.Visible = True
 
         End Select
+        CHK_UseDistributionAngleAct_CheckedChanged(sender, e)
     End Sub
 
     Private Sub BTNOk_Click(sender As Object, e As EventArgs) Handles BTNOk.Click
+        If Not FormValuesAreValid() Then
+            MsgBox("Please enter a number in every numeric field.")
+            Return
+        End If
         Me.GetVals = -1
         Me.Hide()
     End Sub
+
+    ''' <summary>
+    ''' Checks that every numeric box converts the same way GetForm converts it.
+    ''' </summary>
+    Private Function FormValuesAreValid() As Boolean
+        Try
+            For Each T As Control In New Control() {TXT_WactMAX, TXT_WactMIN, TXT_WpassMax, TXT_WpassMIN,
+                    TXT_ActErrorLimit, TXT_AutoKa_Dxi, TXT_AutoKa_DXtol, TXT_AutoKa_XmaxM, TXT_AUTOKa_Xmin_M,
+                    TXT_AutoKa_DZ, TXT_StepIncrement, TXT_AutoKp_Dxi, TXT_AutoKp_DXtol, TXT_AutoKp_XmaxM,
+                    TXT_AUTOKp_Xmin_M, TXT_AutoKp_DZ, TXT_THETA}
+                Dim D As Double = CDbl(T.Text)
+            Next
+            Dim NA As Integer = CInt(TXT_AutoKa_Np.Text)
+            Dim NP As Integer = CInt(TXT_AutoKp_Np.Text)
+            Return True
+        Catch ex As Exception
+            Return False
+        End Try
+    End Function
 
     Private Sub BTNCancel_Click(sender As Object, e As EventArgs) Handles BTNCancel.Click
         Me.Hide()
