@@ -16,6 +16,7 @@ Public Class FRM_BIM_EXPORT
   End Sub
   Private Sub UpdateFRM()
     CHK_EXCAVATION.Checked = ExportDeepEX3DtoJSONBIM.ExportExcavationSurfacesStatus
+    PAN_EXC.Visible = CHK_EXCAVATION.Checked
     CHK_SLABS3D.Checked = ExportDeepEX3DtoJSONBIM.ExportSlabs3Dstatus
     CHK_SupportElements.Checked = ExportDeepEX3DtoJSONBIM.ExportSupportElementsStatus
 
