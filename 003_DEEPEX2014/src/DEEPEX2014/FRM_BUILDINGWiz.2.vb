@@ -195,25 +195,26 @@ Partial Public Class FRM_BuildingWiz
 
                 Dim TOT = DGR_ACT.Rows.Count - 1
                 If TOT >= 0 Then
-                    ' ReDim without Preserve resets every entry to False, so a cell holding
+                    ' A new array starts with every entry False, so a cell holding
                     ' anything other than 0 or 1 leaves its section inactive.
-                    ReDim B.IsActive(TOT)
+                    Dim NewActive(TOT) As Boolean
 
                     For i = 0 To TOT
                         ICheck = CType(DGR_ACT.Item(0, i).Value, Integer)
                         If ICheck = 0 Then
-                            B.IsActive(i) = False
+                            NewActive(i) = False
                         ElseIf ICheck = 1 Then
-                            B.IsActive(i) = True
+                            NewActive(i) = True
                         End If
                     Next
+                    B.IsActive = NewActive
                 Else
                     ' With no rows the building gets a single entry, active in section 0.
                     ReDim B.IsActive(0)
                     B.IsActive(0) = True
                 End If
             Catch ex As Exception
-
+                MsgBox(ex.Message, MsgBoxStyle.Exclamation, MyProgName)
             End Try
         End If
 
@@ -276,8 +277,9 @@ Partial Public Class FRM_BuildingWiz
 
     Private Sub UpdatePileOpts(ByRef B As Building)
         Dim i As Integer
+        CBX_PILESECTION.Items.Clear()
         For i = 0 To Project3D.NonHelicalSections.Count - 1
-            ' Items are appended to whatever the list already holds.
+            ' Items are appended after the list is cleared.
             CBX_PILESECTION.Items.Add(i + 1 & ": " & Project3D.NonHelicalSections(i).Name)
         Next
         ' Clamps the stored index to the last section, so 5 stored with 3 sections selects index
@@ -363,6 +365,8 @@ Partial Public Class FRM_BuildingWiz
                     GetVals = True  'Si quiero cambios y que lo lea
                 End With
             Else ' Do not change anything
+                Me.Hide()
+                Exit Sub
             End If
         Else
             GetVals = True
@@ -409,7 +413,7 @@ Partial Public Class FRM_BuildingWiz
             Throw New System.Exception("This is a required field")
         End If
 
-        Dim a As Long
+        Dim a As Double
         Dim myStr As String
         Dim Mynumeric As Boolean
         myStr = sender.Text
@@ -418,10 +422,8 @@ Partial Public Class FRM_BuildingWiz
             Throw New System.Exception("Enter a numeric value")
         End If
         If Mynumeric Then
-            ' Conversion to Long rounds, so -0.4 becomes 0 and passes while -0.6 becomes -1 and is
-            ' rejected. A value beyond the Long range throws, and the caller shows that message as
-            ' the error.
-            a = CType(sender.Text, Long)
+            ' Conversion to Double keeps the fraction, so any value below zero is rejected.
+            a = CType(sender.Text, Double)
             If a < 0 Then
                 Throw New System.Exception("Enter a positive value")
             End If
