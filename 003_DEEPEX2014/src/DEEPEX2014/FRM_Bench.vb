@@ -387,9 +387,9 @@ Public Class FRM_Bench
 
             Dim msg As String
             Dim maxL As Integer = CInt(TXT_Pr2.Text)
-            ' The upper bound is the larger of the To value and the stage count. The To box's own
+            ' The upper bound is the smaller of the To value and the stage count. The To box's own
             ' check keeps To ≥ From.
-            maxL = Math.Max(maxL, Project3D.DesignSections(nSectionCur).GetNumberOfStages)
+            maxL = Math.Min(maxL, Project3D.DesignSections(nSectionCur).GetNumberOfStages)
             Dim MinL As Integer = 0
             If value < MinL Or value > maxL Then
                 msg = "Enter a stage between " & MinL & " and " & maxL
@@ -457,7 +457,7 @@ Public Class FRM_Bench
         ' ±70° are pulled back to that limit.
         MyVH = Math.Atan(VOV / VOH) * 180 / Math.PI
         If MyVH > 70 Or MyVH < -70 Then
-            VOV = ((MyVH / Math.Abs(MyVH)) * Math.Tan(70 * Math.PI / 180))
+            VOV = ((MyVH / Math.Abs(MyVH)) * Math.Tan(70 * Math.PI / 180)) * VOH
             TXT_V1.Text = VOV
         End If
 
@@ -495,7 +495,7 @@ Public Class FRM_Bench
         If MyVH > 70 Or MyVH < -70 Then
             VOV = ((MyVH / Math.Abs(MyVH)) * Math.Tan(70 * Math.PI / 180))
             TXT_H1.Text = 1
-            TXT_V1.Text = VOV / VOH
+            TXT_V1.Text = VOV
         End If
 
     End Sub
@@ -781,7 +781,7 @@ Public Class FRM_Bench
                         MyDS.Staging(nW).S(i).SurfaceR(0).Y = MyELWall
                         ' The start is moved out by this wall type's pile offset.
                         MyDS.Staging(nW).S(i).SurfaceR(0).X = MyDS.Staging(nW).MyWall.X + MyDS.Staging(nW).MyWall.W + WallOffset(nW)
-                        dx = Math.Abs(MyDS.ProjectInfo.Right - MyDS.Staging(nW).S(i).SurfaceR(0).X)
+                        dx = Math.Abs(MyXlimit - MyDS.Staging(nW).S(i).SurfaceR(0).X)
                         MyDS.Staging(nW).S(i).SurfaceR(1).Y = MyELWall + Math.Tan(alpha) * dx
                         MyDS.Staging(nW).S(i).SurfaceR(1).X = MyXlimit
                     End If
