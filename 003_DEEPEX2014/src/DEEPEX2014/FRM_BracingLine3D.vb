@@ -95,7 +95,7 @@ Public Class FRM_BracingLine3D
     End Sub
     Private Sub BTN_ADD_Click(sender As System.Object, e As System.EventArgs) Handles BTN_ADD.Click
         Dim n = Me.LST.Items.Count - 1
-        Dim sn = "Set " & n + 1
+        Dim sn = "Set " & n + 2
 
         n = n + 1
 
@@ -117,14 +117,16 @@ Public Class FRM_BracingLine3D
     End Sub
 
     Private Sub BTN_DEL_Click(sender As System.Object, e As System.EventArgs) Handles BTN_DEL.Click
-        Dim n = WLS.LoadingPatterns.Count - 2
+        Dim n = WLS.LoadingPatterns.Count - 1
         If n <= 0 Then
+            WLS.LoadingPatterns.Clear()
             Me.LST.Items.Clear()
             Me.BTN_DEL.Enabled = False
         Else
             Dim j = Me.LST.SelectedIndex
             WLS.LoadingPatterns.RemoveAt(j)
             Me.LST.Items.RemoveAt(j)
+            Me.LST.SelectedIndex = Math.Min(j, Me.LST.Items.Count - 1)
         End If
 
     End Sub
