@@ -25,7 +25,8 @@ Public Class FRM_BracketWizard
         Me.ShowDialog()
         If GetVals Then
             STRsec = CBX_STRUT.SelectedIndex
-            Spacing = TXT_S.Text
+            Dim s As Double
+            If Double.TryParse(TXT_S.Text, s) Then Spacing = s
         End If
 
 
@@ -65,8 +66,8 @@ Public Class FRM_BracketWizard
         If frm.GetValues Then
             UpdateStrutCombo(CBX_STRUT)
             Dim prev = Project3D.Struts.GetUpperBound(0)
-            ind = Math.Max(prev, ind)
-            If ind < prev Then ind = prev
+            ind = Math.Min(prev, ind)
+            If ind > prev Then ind = prev
             CBX_STRUT.SelectedIndex = ind
         End If
     End Sub
