@@ -288,6 +288,10 @@ Partial Public Class FRM_BreakwaterWizard
         CBX_RT_Wall.SelectedIndex = o.RT_WallIndex + 1
 
         CHK_IsRevetment.Checked = o.IsRevetment
+        UpdateBreakwaterType(CBX_BreakwaterType.SelectedIndex + 1)
+        CHK_UseWall.Checked = o.UseRTwall
+        GRB_CROWN_WALL.Visible = CHK_UseWall.Checked
+        GroupBox6.Visible = CHK_UseWall.Checked
 
         UpdateArmorDGV(o.ArmorLayers, DGV_ARMORS)
         CHK_ExtendCoreRight.Checked = o.SPECIFY_CORE_EXTENSION_RIGHT
@@ -320,6 +324,7 @@ Partial Public Class FRM_BreakwaterWizard
         o.HarborSide_DepthBelowRoadway = TXT_HarborSide_DepthBelowRoadway.Text
         o.HarborSide_SurfaceEL = TXT_HarborSide_SurfaceEL.Text
         o.UseFilterLayer = CHK_UseFilterLayer.Checked
+        o.FilterLayer.Thickness = TXT_FilterT.Text
         o.TOP_ROCK_ARMOR_ELEVATION_TYPE = CBX_TOP_EL_ARMOR.SelectedIndex
         o.SOIL_INDEX = GetCBXSoilMaterialBreakwater(CBX_SOIL_TYPE)
         o.TOP_WIDTH = TXT_Width.Text
