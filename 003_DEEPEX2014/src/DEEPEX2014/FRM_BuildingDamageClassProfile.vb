@@ -105,9 +105,10 @@ Public Class FRM_BuildingDamageClassProfile
         B.ExistingStructuralCondition = CBX_ExistingStructuralConditions.SelectedIndex - 1
         B.ImportanceCategory = CBX_Importance.SelectedIndex - 1
         B.OccupancyCategory = CBX_Occupancy.SelectedIndex - 1
-        ' The score text boxes are converted implicitly on assignment.
-        B.InitialDamageScore = TXT_InitialScore.Text
-        B.OverallScore = TXT_OverallScore.Text
+        ' The score text boxes are stored only when they hold a number; otherwise B keeps its value.
+        Dim Score As Double
+        If Double.TryParse(TXT_InitialScore.Text, Score) Then B.InitialDamageScore = Score
+        If Double.TryParse(TXT_OverallScore.Text, Score) Then B.OverallScore = Score
     End Sub
 
     Private Sub BTN_RECALC_Click(sender As Object, e As EventArgs) Handles BTN_RECALC.Click
