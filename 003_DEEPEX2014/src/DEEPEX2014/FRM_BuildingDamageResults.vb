@@ -271,7 +271,7 @@ Public Class FRM_BuildingDamageResults
         BuildingDamage.Set_BoscardinCordingCategoryLine(3, BX, AX, 20)
         C.addCurve(New correlationControl.GraphCurve(BuildingDamage.DAMAGE_DESCRIBE(3), Color.Orange, BX, AX))
         BuildingDamage.Set_BoscardinCordingCategoryLine(4, BX, AX, 25)
-        C.addCurve(New correlationControl.GraphCurve(BuildingDamage.DAMAGE_DESCRIBE(4), Color.Blue, BX, AX))
+        C.addCurve(New correlationControl.GraphCurve(BuildingDamage.DAMAGE_DESCRIBE(4), Color.Red, BX, AX))
 
     End Sub
     Private Sub SetBoscardingPointsOnGraph(ByRef B As Object, ByRef C As correlationControl.CorrelationValuePicker, ByRef MyN1 As Integer)
@@ -320,7 +320,7 @@ Public Class FRM_BuildingDamageResults
         BuildingDamage.Set_BurlandHogging(3, BX, AX, True)
         C.addCurve(New correlationControl.GraphCurve(BuildingDamage.DAMAGE_DESCRIBE(3), Color.Orange, BX, AX))
         BuildingDamage.Set_BurlandHogging(4, BX, AX, True)
-        C.addCurve(New correlationControl.GraphCurve(BuildingDamage.DAMAGE_DESCRIBE(4), Color.Blue, BX, AX))
+        C.addCurve(New correlationControl.GraphCurve(BuildingDamage.DAMAGE_DESCRIBE(4), Color.Red, BX, AX))
     End Sub
     Private Sub SetHoggingPointsOnGraph(ByRef B As Object, ByRef C As correlationControl.CorrelationValuePicker, ByRef MyN1 As Integer)
         Dim BX(), AX() As Double
