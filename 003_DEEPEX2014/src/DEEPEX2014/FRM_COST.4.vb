@@ -353,7 +353,7 @@ Partial Public Class FRM_COST
         C.C_WTR.Wells_INST = CDbl(TXT_Well_INST.Text)
         C.C_WTR.Wells_MAT = CDbl(TXT_Well_MAT.Text)
         C.C_WTR.Pumps_INST = CDbl(TXT_Pump_INST.Text)
-        TXT_Wells_ST_D.Text = C.C_WTR.Wells_ST_D
+        C.C_WTR.Wells_ST_D = CDbl(TXT_Wells_ST_D.Text)
         C.C_WTR.Include_Pumps = CHK_Include_Pumps.Checked
         C.C_WTR.Include_wells = CHK_Dewater_Wells.Checked
         If RB_Dewatering_Yes.Checked = True Then C.C_WTR.Include = True
@@ -403,7 +403,7 @@ Partial Public Class FRM_COST
         Dim num As String
         num = sender.Text
         Dim valid As Boolean
-        Dim enteredSalary As Long
+        Dim enteredSalary As Double
 
         valid = IsNumeric(num)
         If valid = False Then
