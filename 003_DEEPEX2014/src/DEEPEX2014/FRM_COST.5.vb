@@ -204,7 +204,7 @@ Partial Public Class FRM_COST
         End Try
     End Sub
 
-    Private Sub TXT_COSTS_Exc_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles TXT_Exc_Soil_Equip.Validating, TXT_Exc_Rock_Equip.Validating, TXT_Back_MAT.Validating, TXT_Back_LAB.Validating, TXT_Compaction.Validating, TXT_EXC_Expand.Validating, TXT_Exc_Mult.Validating
+    Private Sub TXT_COSTS_Exc_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles TXT_Exc_Soil_Equip.Validating, TXT_Exc_Rock_Equip.Validating, TXT_Haul_Equip.Validating, TXT_Back_MAT.Validating, TXT_Back_LAB.Validating, TXT_Compaction.Validating, TXT_EXC_Expand.Validating, TXT_Exc_Mult.Validating
         Try
             ValidateNumber(sender)
             Dim txtLength As Double = CDbl(sender.text)
@@ -487,7 +487,10 @@ Partial Public Class FRM_COST
             ' project uses another system.
             Ctemp.UnitSystem = 1
             Open_Default_GeneralCost(Ctemp, filename, Cur, file_units)
+            ' A file that cannot be opened is reported inside, leaves Cur empty and Ctemp in project units.
+            If Cur.DES Is Nothing Then Ctemp.UnitSystem = Project3D.GeneralInfo.UnitSystem
         Catch ex As Exception
+            Ctemp.UnitSystem = Project3D.GeneralInfo.UnitSystem
             MsgBox(ex.ToString, , "DEEP ERROR: COULD NOT OPEN DEFAULT COST DATABASE")
         End Try
 
