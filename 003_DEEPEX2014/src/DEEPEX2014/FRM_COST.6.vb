@@ -43,7 +43,7 @@ Partial Public Class FRM_COST
 
 
                     ' Errors from the form refresh are shown to the user. Errors from applying the
-                    ' crews fall through to the outer catch and are ignored.
+                    ' crews fall through to the outer catch, which shows them as well.
                     Call Update_Excavation_Cost(Ctemp)
 
 
@@ -55,6 +55,8 @@ Partial Public Class FRM_COST
 
             End If
         Catch ex As Exception
+
+            MsgBox(ex.ToString)
 
         End Try
 
@@ -111,13 +113,13 @@ Partial Public Class FRM_COST
     End Sub
 
     ''' <summary>
-    ''' Tieback crews use group 2, item 0. The picker itself is still opened with group 0, item 0.
+    ''' Tieback crews use group 2, item 0 in both the picker and the cost data.
     ''' </summary>
     Private Sub BTN_TB_DATABASE_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTN_TB_DATABASE2.Click
 
 
         Dim TEST As Boolean
-        Dim FORM As FRM_Crews = New FRM_Crews(0, 0, TEST, nSectionCur)
+        Dim FORM As FRM_Crews = New FRM_Crews(2, 0, TEST, nSectionCur)
         Try
 
 
@@ -330,8 +332,9 @@ Partial Public Class FRM_COST
                 Dim FileLocationSTR As String = OpenFileDialog1.FileName
 
                 'NEED TO TEMPORARILY DEFINE THE UNITS OF THIS COST FILE UNTIL WE READ FROM IT
+                MyI = Ctemp.UnitSystem
                 Ctemp.UnitSystem = 1
-                Open_Default_GeneralCostLocal(Ctemp, FileLocationSTR, tempCUR, Ctemp.UnitSystem)
+                Open_Default_GeneralCostLocal(Ctemp, FileLocationSTR, tempCUR, MyI)
 
             End If
 
@@ -420,12 +423,18 @@ Partial Public Class FRM_COST
 
         Catch ex As Exception
             MsgBox("FILE NOT FOUND:" & FileLocationTemp)
-            ' Skips parsing and goes straight to closing the file number.
+            ' Restores the caller's unit system, skips parsing and goes to closing the file number.
+            C.UnitSystem = MyI
             GoTo CleanExit
         End Try
         Dim CodeDUMMY As String = "~"
 
-        Call MOD_COST.Open_DeepCostOptions(tStoreTXT, C, CodeDUMMY, Project3D)
+        Try
+            Call MOD_COST.Open_DeepCostOptions(tStoreTXT, C, CodeDUMMY, Project3D)
+        Catch ex As Exception
+            FileClose(FilNum)
+            Throw
+        End Try
 CleanExit:
         ' Closing is attempted on every path. Errors are ignored because the file may never have
         ' been opened.
