@@ -33,6 +33,7 @@ Partial Public Class FRM_CPT
         Dim TXT As String = (sender.text)
 
         i = Me.LST_CPT.SelectedIndex
+        If i < 0 Then Exit Sub
 
         Me.MyCPT(i).nKT = CDbl(sender.Text)
 
@@ -145,13 +146,13 @@ Partial Public Class FRM_CPT
     ''' CreateCPTTableSample. CDbl and CInt throw on non-numeric text and are not caught here.
     ''' </summary>
     Private Sub GetCPTform(ByRef MyC As MOD_ImportCPT.CPTlog)
-        Me.TXT_Name.Text = (MyC.Name)
         Dim name As String
         ' An empty name is stored as a single space, as UpdateCPTform also does, so a log name is
         ' never empty.
         If TXT_Name.Text = "" Then : name = " " : Else : name = TXT_Name.Text : End If
 
         MyC.Name = name
+        Me.TXT_Name.Text = (MyC.Name)
 
         MyC.WaterDepth = CDbl(Me.TXT_WaterDepth.Text)
         MyC.Test_Depth = CDbl(Me.TXT_TestDepth.Text)
@@ -260,7 +261,7 @@ Partial Public Class FRM_CPT
             Me.COL_StdDevG0.HeaderText = Me.COL_StdDevG0.HeaderText
             Me.COL_StdDevSuRatio.HeaderText = Me.COL_StdDevSuRatio.HeaderText
 
-            Me.COL_stdDevEs.HeaderText = Me.COL_stdDevEs.HeaderText & " (tsf)"
+            Me.COL_stdDevEs.HeaderText = Me.COL_stdDevEs.HeaderText & " (MPa)"
 
         Else
             Me.LAB_TD.Text = "ft" : Me.LAB_WD.Text = "ft" : Me.Label1.Text = "ft"
@@ -335,7 +336,7 @@ Partial Public Class FRM_CPT
         Me.COL_StdDevOCR.HeaderText = Me.COL_StdDevOCR.HeaderText
         Me.COL_StdDevN60.HeaderText = Me.COL_StdDevN60.HeaderText
         Me.COL_StdDevM.HeaderText = Me.COL_StdDevM.HeaderText
-        Me.COL_StdDevKsbt.HeaderText = Me.COL_StdDevKsbt.HeaderText & " (m/s)"
+        Me.COL_StdDevKsbt.HeaderText = Me.COL_StdDevKsbt.HeaderText & " (" & MyI.UnitL & "/s)"
         Me.COL_StdDevgamma.HeaderText = Me.COL_StdDevgamma.HeaderText & " (" & MyI.UnitDS & ")"
         Me.COL_StdDevFriction.HeaderText = Me.COL_StdDevFriction.HeaderText & " (" & MyI.UnitS & ")"
         Me.COL_StdDevG0.HeaderText = Me.COL_StdDevG0.HeaderText
@@ -403,15 +404,14 @@ Partial Public Class FRM_CPT
                     ' aborts the export partway through the logs.
                     MYCPTPROFILER.RANGE_PERCENT = CDbl(Me.TXT_RANGE_PERCENT.Text)
 
-                    ' Each new boring is copied from Project3D.Borings(boringindex). After the
-                    ' first log, that index points at the boring added on the previous pass, so
-                    ' later logs copy that boring instead of the design section's boring.
+                    ' Each new boring is copied from Project3D.Borings(boringindex), the design
+                    ' section's boring, for every log.
                     Dim Myboring As New MOD_BoringClass.Boring(False, False) : Call Project3D.Borings(boringindex).CopyTo(Myboring, False, True)
                     MYCPTPROFILER.SetSoilTypesAndBoring(Boring.z, Project3D.Soils, Boring, Myboring, water, Project3D.GeneralInfo, False, checkvalueB)
 
                     ' The name uses the count after adding. If 4 borings existed, the new one is
                     ' the 5th and is named "B-5".
-                    Project3D.Borings.Add(Myboring) : boringindex = Project3D.Borings.Count - 1 : Project3D.Borings(boringindex).Name = "B-" & Project3D.Borings.Count
+                    Project3D.Borings.Add(Myboring) : Project3D.Borings(Project3D.Borings.Count - 1).Name = "B-" & Project3D.Borings.Count
                 Next
 
             Else
