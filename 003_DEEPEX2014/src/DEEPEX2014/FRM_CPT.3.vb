@@ -63,6 +63,7 @@ Partial Public Class FRM_CPT
                 MsgBox("Borings imported", vbOKOnly, "Geobase: CPT interpretation complete")
             End If
         Catch ex As Exception
+            MsgBox(ex.Message, vbOKOnly, "Warning")
         End Try
     End Sub
 
@@ -75,7 +76,8 @@ Partial Public Class FRM_CPT
         Try
             ' A blank or non-numeric entry keeps the cell in edit mode and puts the conversion
             ' message on the grid.
-            VALUE = CDbl(sender(iCol, iRow).Value.ToString)
+            VALUE = CDbl(e.FormattedValue.ToString)
+            ErrorProvider1.SetError(sender, "")
         Catch ex As Exception
             e.Cancel = True
             ErrorProvider1.SetError(sender, ex.Message)
