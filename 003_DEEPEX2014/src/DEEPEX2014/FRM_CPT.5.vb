@@ -61,6 +61,8 @@ Partial Public Class FRM_CPT
             FileClose(119)
             i = MyCPT.Count
         Catch ex As Exception
+            i = -1
+            MsgBox(ex.ToString, MsgBoxStyle.OkOnly, "Error importing CPT file")
         Finally
             FileClose(119)
         End Try
