@@ -149,6 +149,16 @@ Public Class FRM_ClearenceCalculations
     Private Sub BTNOk_Click(sender As Object, e As EventArgs) Handles BTNOk.Click
         ' Hide ends the modal loop without disposing the form, so the constructor can still read
         ' the controls afterwards.
+        ' After a Calculate, the cover is worked out again from what the boxes now hold, so the
+        ' bars and the cover returned agree. Text that is not a number keeps the dialog open.
+        If ValuesChanged = True Then
+            Try
+                BTN_Estimate_Click(sender, e)
+            Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.OkOnly, "Clearance")
+                Exit Sub
+            End Try
+        End If
         GetVals = True
         Me.Hide()
     End Sub
