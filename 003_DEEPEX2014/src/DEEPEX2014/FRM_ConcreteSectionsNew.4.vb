@@ -50,14 +50,14 @@ Partial Public Class FRM_ConcreteSectionsNew
             CopySections(SEC, MyC1(i))
         Next
 
-        ' This runs after the working copy is made and before the dialog opens, so the caller's
-        ' section keeps this name even when the dialog is not confirmed.
-        If SEC.Name = "" Then
-            SEC.Name = "CIDH"
+        ' This runs after the working copy is made and before the dialog opens, so only the
+        ' working copy takes this name until the dialog is confirmed.
+        If MyC1(0).Name = "" Then
+            MyC1(0).Name = "CIDH"
         End If
 
         For i = 0 To UB
-            LST_ConcreteSections.Items.Add(SEC.Name)
+            LST_ConcreteSections.Items.Add(MyC1(i).Name)
         Next
 
         Dim aMAT As Integer
@@ -145,6 +145,7 @@ Partial Public Class FRM_ConcreteSectionsNew
 
                 Next
                 El_Type = 0
+                isBeam = True
                 For i As Int32 = 0 To UB
                     LST_ConcreteSections.Items.Add(Sections_Beams(i).Name)
                 Next
