@@ -252,11 +252,11 @@ BTN_Steel.Click, BTN_Timber.Click
                     ' user has already set are kept.
                     MyC1(LST_ConcreteSections.SelectedIndex).Tf = Math.Round(MyC1(LST_ConcreteSections.SelectedIndex).H / 4, 3)
                 End If
-                If MyC1(LST_ConcreteSections.SelectedIndex).Bf = 0 Then
-                    MyC1(LST_ConcreteSections.SelectedIndex).Bf = Math.Round(MyC1(LST_ConcreteSections.SelectedIndex).Tw * 3, 3)
-                End If
                 If MyC1(LST_ConcreteSections.SelectedIndex).Tw = 0 Then
                     MyC1(LST_ConcreteSections.SelectedIndex).Tw = Math.Round(MyC1(LST_ConcreteSections.SelectedIndex).H / 2, 3)
+                End If
+                If MyC1(LST_ConcreteSections.SelectedIndex).Bf = 0 Then
+                    MyC1(LST_ConcreteSections.SelectedIndex).Bf = Math.Round(MyC1(LST_ConcreteSections.SelectedIndex).Tw * 3, 3)
                 End If
 
             Case 1
