@@ -35,10 +35,14 @@ Partial Public Class FRM_ConcreteSectionsNew
                 Me.Invalidate()
         End Select
     End Sub
+    Private deletingUserRowIndex As Integer = -1
+    Private Sub DGV_User_RowDeleting(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DGV_User.UserDeletingRow
+        deletingUserRowIndex = e.Row.Index
+    End Sub
     Private Sub DGV_User_RowDeleted(sender As Object, e As DataGridViewRowEventArgs) Handles DGV_User.UserDeletedRow
         On Error Resume Next
         Dim T As Integer = LST_ConcreteSections.SelectedIndex
-        MyC1(T).DeleteUserReinforcementLayer(DGV_User.CurrentRow.Index)
+        MyC1(T).DeleteUserReinforcementLayer(deletingUserRowIndex)
         UpdateUserGrid(MyC1(T), DGV_User)
         PIC_Draw1.Invalidate()
     End Sub
@@ -135,6 +139,7 @@ recalcError:
         Dim T As Integer = LST_ConcreteSections.SelectedIndex
         Dim R As Integer = DGR_SteelBeams.CurrentRow.Index
         MyC1(T).SteelBMS.RemoveAt(R)
+        ResetDetailedSection(T)
         SCL = DetailSec(T).SetDrawScale(0, 0, PIC_Draw1.Height, PIC_Draw1.Width, LocalInfo)
         Me.Invalidate() : PIC_Draw1.Invalidate()
     End Sub
@@ -361,7 +366,7 @@ recalcError:
             ' M goes on X and N on Y, matching the axis titles above.
             CVP.addCurve(New correlationControl.GraphCurve("M-N", Color.Red, dsc.Menv, dsc.Nenv))
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
@@ -446,7 +451,7 @@ recalcError:
         Dim N As Integer = MyC1(sidx).PRS.PrestressStrands.Count
         Dim nL As New ReinforcementLayer
         ' The new strand layer takes its bar R from the material selected in the combo.
-        nL.R = PrestressedReinforcements(CBX_MAT_TYPE_PRESTRESS.SelectedIndex).R
+        nL.R = PrestressedReinforcements(Math.Max(CBX_MAT_TYPE_PRESTRESS.SelectedIndex, 0)).R
         MyC1(sidx).PRS.PrestressStrands.Add(nL)
         UpdatePrestressUserGrid(MyC1(sidx), DGV_PrestressedBars)
     End Sub
