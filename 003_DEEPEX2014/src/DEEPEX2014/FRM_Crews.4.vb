@@ -325,8 +325,8 @@ Partial Public Class FRM_Crews
                 ValName = "m^2"
         End Select
 
-        A1 = TXT_W_E1.Text
         Try
+            A1 = TXT_W_E1.Text
             ValidateNumber(sender)
             Awfe0 = sender.text
 
@@ -374,8 +374,8 @@ Partial Public Class FRM_Crews
                 ValName = "m^2"
         End Select
 
-        A1 = TXT_EX_E1.Text
         Try
+            A1 = TXT_EX_E1.Text
             ValidateNumber(sender)
             Awfe0 = sender.text
 
@@ -420,8 +420,8 @@ Partial Public Class FRM_Crews
                 ValName = "m^2"
         End Select
 
-        A1 = TXT_SUP_E1.Text
         Try
+            A1 = TXT_SUP_E1.Text
             ValidateNumber(sender)
             Awfe0 = sender.text
 
@@ -466,8 +466,8 @@ Partial Public Class FRM_Crews
                 ValName = "m^2"
         End Select
 
-        A0 = TXT_W_E0.Text
         Try
+            A0 = TXT_W_E0.Text
             ValidateNumber(sender)
             Awfe0 = sender.text
             If Awfe0 < 0 Then
