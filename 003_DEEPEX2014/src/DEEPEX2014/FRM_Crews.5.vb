@@ -20,10 +20,10 @@ Partial Public Class FRM_Crews
                 dsMin = 50
                 myAreaUNIT = "m^2"
         End Select
-        ' TXT_EX_E0 must already hold a number, because it is converted before the Try and its
-        ' errors do not reach ErrorProvider1.
-        ds0 = CDbl(TXT_EX_E0.Text)
+        ' TXT_EX_E0 is converted inside the Try, so text there that is not a number is shown on
+        ' ErrorProvider1 and cancels this box instead of escaping the handler.
         Try
+            ds0 = CDbl(TXT_EX_E0.Text)
             ValidateNumber(sender)
             ds = CDbl(sender.text)
             If ds < 0 Then
@@ -71,9 +71,9 @@ Partial Public Class FRM_Crews
                 dsMin = 50
                 myAreaUNIT = "m^2"
         End Select
-        ' TXT_SUP_E0 must already hold a number, because it is converted outside the Try.
-        ds0 = CDbl(TXT_SUP_E0.Text)
+        ' TXT_SUP_E0 is converted inside the Try, as for the excavation box above.
         Try
+            ds0 = CDbl(TXT_SUP_E0.Text)
             ValidateNumber(sender)
             ds = CDbl(sender.text)
             If ds < 0 Then
@@ -131,14 +131,16 @@ Partial Public Class FRM_Crews
     End Sub
 
     ''' <summary>
-    ''' There is no sign check here, so any number that passes ValidateNumber is accepted, including
-    ''' a negative one.
+    ''' Zero is accepted and negatives are rejected, as in the other delay boxes.
     ''' </summary>
     Private Sub TXT_TwallDelay_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles TXT_Wall_Tdelay.Validating
         Dim s1 As Double
         Try
             ValidateNumber(sender)
             s1 = CDbl(sender.text)
+            If s1 < 0 Then
+                Throw New Exception("Time delay must be greater or equal to zero")
+            End If
         Catch ex As Exception
             e.Cancel = True
             ErrorProvider1.SetError(sender, ex.Message)
