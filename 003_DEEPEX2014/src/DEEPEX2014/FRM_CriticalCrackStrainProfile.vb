@@ -26,6 +26,15 @@ Public Class FRM_CriticalCrackStrainProfile
         ' Fügen Sie Initialisierungen nach dem InitializeComponent()-Aufruf hinzu.
         InitFormLocale(Me)
         tempC.AddRange(CriticalCrackingStrainProfiles)
+        ' Keeps the critical strains so that Cancel can put them back.
+        Dim oldCrit As New List(Of Double())
+        For Each prof As CriticalCrackingStrainProfile In tempC
+            Dim V(prof.ModeOfDeformation.Count - 1) As Double
+            For r As Integer = 0 To V.Length - 1
+                V(r) = prof.ModeOfDeformation(r).eCrit
+            Next
+            oldCrit.Add(V)
+        Next
         COL_Type.Items.AddRange(CriticalCrackingStrainProfile.ModeDescribeS)
         UpdateCBXlist()
 
@@ -42,6 +51,15 @@ Public Class FRM_CriticalCrackStrainProfile
             ' The shared list is replaced only after OK; Cancel discards edits held in tempC.
             CriticalCrackingStrainProfiles.Clear()
             CriticalCrackingStrainProfiles.AddRange(tempC)
+        Else
+            ' The profiles in tempC are shared, so the kept critical strains are written back.
+            For pIdx As Integer = 0 To tempC.Count - 1
+                For r As Integer = 0 To oldCrit(pIdx).Length - 1
+                    Dim tmpDef As DeformationModeBuilding = tempC(pIdx).ModeOfDeformation(r)
+                    tmpDef.eCrit = oldCrit(pIdx)(r)
+                    tempC(pIdx).ModeOfDeformation(r) = tmpDef
+                Next
+            Next
 
         End If
     End Sub
