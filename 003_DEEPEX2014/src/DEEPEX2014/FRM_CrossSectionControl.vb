@@ -242,14 +242,14 @@ SkipClicks:
                 Xrtemp = MyLocalG.Xmax
                 DX = (Xltemp + Xrtemp) / 2
                 Delta = xCur
-                Delta = Delta + DX / 4
+                Delta = (Delta - DX) * (1 - ZoomIO)
                 MyLocalG.Xmin += Delta
                 MyLocalG.Xmax += Delta
                 Xltemp = MyLocalG.Ymax
                 Xrtemp = MyLocalG.Ymin
                 DX = (Xltemp + Xrtemp) / 2
                 Delta = zCur
-                Delta = Delta + DX / 4
+                Delta = (Delta - DX) * (1 - ZoomIO)
                 MyLocalG.Ymax += Delta
                 MyLocalG.Ymin += Delta
             Else
@@ -258,14 +258,14 @@ SkipClicks:
                     Xrtemp = MyLocalG.Xmax
                     DX = (Xltemp + Xrtemp) / 2
                     Delta = xCur
-                    Delta = Delta + DX / 4
+                    Delta = (Delta - DX) * (1 - ZoomIO)
                     MyLocalG.Xmin += Delta
                     MyLocalG.Xmax += Delta
                     Xltemp = MyLocalG.Ymax
                     Xrtemp = MyLocalG.Ymin
                     DX = (Xltemp + Xrtemp) / 2
                     Delta = zCur
-                    Delta = Delta + DX / 4
+                    Delta = (Delta - DX) * (1 - ZoomIO)
                     MyLocalG.Ymax += Delta
                     MyLocalG.Ymin += Delta
                 End If
@@ -340,11 +340,15 @@ SkipClicks:
     Private Sub DrawRoutines123()
         If IsUpdating Then Exit Sub
         Dim g As Graphics
+        Dim windowG As Graphics = Nothing
         Try
             currentContext = BufferedGraphicsManager.Current
-            myBuffer = currentContext.Allocate(Me.CreateGraphics, Me.DisplayRectangle)
+            windowG = Me.CreateGraphics
+            myBuffer = currentContext.Allocate(windowG, Me.DisplayRectangle)
         Catch ex As Exception
-
+            ' The previous buffer was disposed, so a frame that cannot get a buffer is skipped.
+            If windowG IsNot Nothing Then windowG.Dispose()
+            Exit Sub
         End Try
         g = myBuffer.Graphics
         g.Clear(System.Drawing.Color.White)
@@ -412,6 +416,8 @@ SkipClicks:
         Catch ex As Exception
         End Try
         myBuffer.Render()
+        myBuffer.Dispose()
+        If windowG IsNot Nothing Then windowG.Dispose()
     End Sub
 
     Private Sub Form_Paint(sender As Object, pe As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
@@ -548,8 +554,8 @@ SkipClicks:
         ' HScrollBar2 spans -5..5, so the two lengths differ by at most 20.
         HScrollBar1.Value = (csec.FenceDiagramtoplength + csec.FenceDiagrambottomlength) / 2
         txtbox_lengthtop.Text = HScrollBar1.Value
-        ' HScrollBar2_Click has no IsUpdating check. Setting this value here can therefore already
-        ' rewrite both lengths from the bars and raise the regeneration flag.
+        ' HScrollBar2_Click exits while IsUpdating is True, so setting this value here does not
+        ' rewrite the lengths or raise the regeneration flag.
         HScrollBar2.Value = (csec.FenceDiagramtoplength - csec.FenceDiagrambottomlength) / 2
         txtbox_lengthbottom.Text = HScrollBar2.Value
 
@@ -566,14 +572,18 @@ SkipClicks:
     ''' <summary>
     ''' Backspace and digits go through unchanged. Any other key is swallowed and pushes the current
     ''' text into the bar. Typed digits reach the bar only then, for example on Enter. Empty text
-    ''' makes CInt throw.
+    ''' or a value outside the bar's range is ignored.
     ''' </summary>
     Private Sub txtbox_lengthtop_TextChanged(sender As Object, e As KeyPressEventArgs) Handles txtbox_lengthtop.KeyPress
         If Asc(e.KeyChar) <> 8 Then
             If Asc(e.KeyChar) < 48 Or Asc(e.KeyChar) > 57 Then
                 e.Handled = True
 
-                HScrollBar1.Value = CInt(txtbox_lengthtop.Text)
+                Try
+                    HScrollBar1.Value = CInt(txtbox_lengthtop.Text)
+                Catch ex As Exception
+
+                End Try
             End If
         End If
 
@@ -611,7 +621,11 @@ SkipClicks:
         If Asc(e.KeyChar) <> 8 Then
             If Asc(e.KeyChar) < 48 Or Asc(e.KeyChar) > 57 Then
                 e.Handled = True
-                HScrollBar4.Value = CInt(TextBox1.Text)
+                Try
+                    HScrollBar4.Value = CInt(TextBox1.Text)
+                Catch ex As Exception
+
+                End Try
             End If
         End If
         csec.generate_fenced_diagramm = True
@@ -619,6 +633,7 @@ SkipClicks:
     End Sub
 
     Private Sub HScrollBar2_Click(sender As Object, e As EventArgs) Handles HScrollBar2.ValueChanged
+        If IsUpdating = True Then Exit Sub
         txtbox_lengthbottom.Text = HScrollBar2.Value
         csec.FenceDiagramtoplength = (HScrollBar1.Value + HScrollBar2.Value)
         csec.FenceDiagrambottomlength = (HScrollBar1.Value - HScrollBar2.Value)
@@ -684,11 +699,13 @@ SkipClicks:
 
     ''' <summary>
     ''' Applies the factor whatever mode is selected, and stores it on the section. Example: ScaleY
-    ''' 4 and factor 2 give ScaleX 8. Non-numeric text throws on conversion.
+    ''' 4 and factor 2 give ScaleX 8. Non-numeric text and a zero factor are ignored.
     ''' </summary>
     Private Sub TXT_scale_Validated(sender As Object, e As EventArgs) Handles TXT_Scale.Validated
         Dim ContW As Integer = Me.Width
+        If Not IsNumeric(TXT_Scale.Text) Then Exit Sub
         Dim scx As Double = TXT_Scale.Text
+        If scx = 0 Then Exit Sub
         csec.ScalaXfactor = scx
         MyLocalG.ScaleX = MyLocalG.ScaleY * scx
         MyLocalG.Xmax = MyLocalG.Xmin + (ContW - Xo) / MyLocalG.ScaleX
