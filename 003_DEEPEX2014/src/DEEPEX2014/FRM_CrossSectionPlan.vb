@@ -38,9 +38,10 @@ Public Class FRM_CrossSectionPlan
         Me.TXT_Size.Text = a.SizeOnPlan
     End Sub
     Private Sub GetFRM(ByRef c As CrossSectionPlan)
-        ' Only the name is read here; colour, search width, size and points were already written
-        ' to p by their event handlers.
+        ' Only the name and type are read here; colour, search width, size and points were already
+        ' written to p by their event handlers.
         p.Name = Me.TXT_Name.Text
+        p.Path.Type = Me.CBX_Type.SelectedIndex
     End Sub
     Private Sub UpdateDGV(ByRef d As DataGridView, ByRef m As PointPerimeter)
         d.Rows.Clear()
@@ -66,16 +67,16 @@ Public Class FRM_CrossSectionPlan
         Call p.Path.GetDGV(sender, e)
     End Sub
     Private Sub DGV_EXT_AddRow(sender As Object, e As DataGridViewRowEventArgs) Handles DGV_EXT.UserAddedRow
-        Dim i As Integer = e.Row.Index
+        ' The row being typed into: .NET passes the placeholder below it, Mono this row itself.
+        Dim i As Integer = DGV_EXT.CurrentCell.RowIndex
         ' Keeps PT aligned with the grid rows by index, which the delete handler relies on.
         p.Path.PT.Add(New sNodeCl With {.x = 0, .y = 0})
         DGV_EXT.Item(0, i).Value = 0
         DGV_EXT.Item(1, i).Value = 0
     End Sub
-    Private Sub DGV_EXT_DeleteRow(sender As Object, e As DataGridViewRowEventArgs) Handles DGV_EXT.UserDeletedRow
-        Dim i As Integer = e.Row.Index
-        If i < 0 Then Exit Sub
-        p.Path.PT.RemoveAt(i)
+    Private Sub DGV_EXT_DeletingRow(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DGV_EXT.UserDeletingRow
+        ' The point is removed here, while the row still has its index; it is removed only once.
+        p.Path.PT.RemoveAt(e.Row.Index)
     End Sub
     Private Sub BTN_Backcolor_Click(sender As Object, e As EventArgs) Handles BTN_BackColor.Click
         ColorDialog1.Color = p.MyColor
