@@ -197,6 +197,7 @@ Public Class FRM_CustomGraphData
         Dim Msg As String
         n = DGR_L.CurrentCell.RowIndex
         l = DGR_L.Rows.Count - 1
+        If DGR_L.Rows(l).IsNewRow Then l = l - 1
         ' The first and last points are protected so a graph always keeps both ends.
         If n = 0 Then
             Msg = "First row can not be deleted"
@@ -230,8 +231,9 @@ Public Class FRM_CustomGraphData
         Dim i As Integer = DGR_L.CurrentCell.ColumnIndex
         Dim n As Integer = DGR_L.CurrentCell.RowIndex
         Dim j As Integer = DGR_L.Rows.Count - 1
+        If DGR_L.Rows(n).IsNewRow Then Exit Sub
         Try
-            V = DGR_L(i, n).Value
+            V = e.FormattedValue
         Catch ex As Exception
             MsgBox(ex.ToString, , MyProgName + ": Value not acceptable")
             e.Cancel = True
@@ -438,6 +440,7 @@ Public Class FRM_CustomGraphData
             ' Stage1 is lowered to at most Stage2, so entering 2 with Stage1 at 4 stores 2 for
             ' both.
             MyGraphs(i).Stage1 = Math.Min(MyGraphs(i).Stage2, MyGraphs(i).Stage1)
+            Me.TXT_Pr1.Text = MyGraphs(i).Stage1
         Catch ex As Exception
             Me.ErrorProvider1.SetError(sender, ex.Message)
         End Try
@@ -546,7 +549,7 @@ Public Class FRM_CustomGraphData
         Dim iG As Integer = Me.LST.SelectedIndex
         MyColors.AllowFullOpen = False
         MyColors.ShowHelp = True
-        MyColors.Color = Me.BTN_FixColor.BackColor
+        MyColors.Color = Me.BTN_FreeColor.BackColor
         MyColors.ShowDialog()
         Me.BTN_FreeColor.BackColor = MyColors.Color()
         Me.MyGraphs(iG).MyDrawSettings.BackColor = Me.BTN_FreeColor.BackColor
