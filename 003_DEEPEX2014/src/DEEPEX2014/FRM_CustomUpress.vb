@@ -342,8 +342,8 @@ Public Class FRM_CustomUpress
             sender.Text = tmpTextTMIN
             Dim msg As String
             Dim nMaxStageNumber As Integer = CInt(TXT_Pr2.Text)
-            ' The upper limit is the larger of the To box and Nstages.
-            nMaxStageNumber = Math.Max(nMaxStageNumber, Project3D.DesignSections(nSectionCur).Nstages)
+            ' The upper limit is the smaller of the To box and Nstages.
+            nMaxStageNumber = Math.Min(nMaxStageNumber, Project3D.DesignSections(nSectionCur).Nstages)
             Dim nMinStageNumber As Integer = 0
             If tmpTextTMIN < nMinStageNumber Or tmpTextTMIN > nMaxStageNumber Then
                 msg = "Enter a stage between " & CStr(nMinStageNumber) & " and " & CStr(nMaxStageNumber)
