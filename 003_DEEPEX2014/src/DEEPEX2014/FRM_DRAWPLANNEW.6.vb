@@ -79,6 +79,8 @@ Partial Public Class FRM_DrawPlanNew
                             Ans = MsgBox(MS, MsgBoxStyle.YesNo, MyProgName & ": WARNING")
                             If Ans <> MsgBoxResult.Yes Then
                                 SEL_T = -1
+                                Object_Dragging = False
+                                PictureBox1.Visible = False
                                 Exit Try
                             Else
                                 IsCalculated = False
@@ -122,6 +124,7 @@ Partial Public Class FRM_DrawPlanNew
                                         Project3D.Buildings(SEL_N).Calc_LoadsGenMat(Project3D, Project3D.DesignSections(nSectionCur).GetNumberOfStages, Project3D.GeneralInfo, isItAroundDS)
                                     Catch ex As Exception
                                         ForCalctemp = ForCalctemp
+                                        MsgBox("Building loads could not be recalculated." & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, MyProgName & ": ERROR")
                                     End Try
                                 End If
                             Catch ex As Exception
@@ -136,6 +139,9 @@ Partial Public Class FRM_DrawPlanNew
                             Beep()
                             Ans = MsgBox(MS, MsgBoxStyle.YesNo, MyProgName & ":  WARNING")
                             If Ans <> MsgBoxResult.Yes Then
+                                Object_Dragging = False
+                                PictureBox1.Visible = False
+                                SEL_T = -1
                                 Exit Try
                             Else
                                 IsCalculated = False
@@ -154,8 +160,8 @@ Partial Public Class FRM_DrawPlanNew
                             Project3D.Borings(SEL_N).Y = Yclicked
                         End If
                 End Select
-                ' The drag state is cleared only when the Select finishes; an Exit Try above skips
-                ' these lines.
+                ' The drag state is cleared when the Select finishes; an Exit Try above skips
+                ' these lines and clears it itself.
                 Object_Dragging = False
                 PictureBox1.Visible = False
                 SEL_T = -1
@@ -186,9 +192,13 @@ Partial Public Class FRM_DrawPlanNew
         Dim graph As Bitmap = New Bitmap(75, 75)
         Dim G = Graphics.FromImage(graph)
         G.Clear(Color.White)
-        G.FillEllipse(New SolidBrush(Color.Red), New Rectangle(0, 0, graph.Width, graph.Width))
-        G.DrawLine(New Pen(Color.White), 0, 0, graph.Width, graph.Width)
-        G.DrawLine(New Pen(Color.White), graph.Width, 0, 0, graph.Width)
+        Dim br As New SolidBrush(Color.Red)
+        G.FillEllipse(br, New Rectangle(0, 0, graph.Width, graph.Width))
+        br.Dispose()
+        Dim pn As New Pen(Color.White)
+        G.DrawLine(pn, 0, 0, graph.Width, graph.Width)
+        G.DrawLine(pn, graph.Width, 0, 0, graph.Width)
+        pn.Dispose()
         G.Dispose()
 
         Dim imageattr As Imaging.ImageAttributes = New Imaging.ImageAttributes
@@ -196,6 +206,8 @@ Partial Public Class FRM_DrawPlanNew
 
         Dim dest As System.Drawing.Rectangle = New Rectangle(0, 0, graph.Width, graph.Height)
         g1.DrawImage(graph, dest, 0, 0, graph.Width, graph.Height, GraphicsUnit.Pixel, imageattr)
+        imageattr.Dispose()
+        graph.Dispose()
     End Sub
 
     ''' <summary>
