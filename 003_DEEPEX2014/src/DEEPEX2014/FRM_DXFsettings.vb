@@ -301,6 +301,7 @@ Namespace DEEPEX2014
             Next
 
             ' These are the choices 3 to 10 for the number of wall elements.
+            Me.ComboBoxNumElements.Items.Clear()
             For i = 3 To 10
                 Me.ComboBoxNumElements.Items.Add(i)
             Next
@@ -549,6 +550,7 @@ Namespace DEEPEX2014
 
                     Dim g As Graphics = Graphics.FromImage(bmp)
                     g.Clear(CalnotoCad.sg_helper.getDXFcolor(thisLayer.acadColor))
+                    g.Dispose()
 
                     ' The image is tied to its row by this key. Each layer's swatch shows its
                     ' current colour converted from the DXF colour number.
@@ -701,7 +703,7 @@ Namespace DEEPEX2014
                     ser = New System.Xml.Serialization.XmlSerializer(setMaster.GetType())
                     writer = New StreamWriter(filename)
                     ' The inner Finally closes the file even when serialization throws, before the
-                    ' outer handler ignores the error.
+                    ' outer handler reports the error.
                     Try
                         ser.Serialize(writer, setMaster)
                     Finally
@@ -709,7 +711,7 @@ Namespace DEEPEX2014
                     End Try
 
                 Catch ex As Exception
-
+                    MessageBox.Show(Me, "The settings could not be exported: " & ex.Message, "Export Settings XML", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
 
             End If
@@ -741,30 +743,34 @@ Namespace DEEPEX2014
                         reader.Close()
                     End Try
 
-                    ' The loaded settings replace the working copies directly rather than being
-                    ' copied. A file without a view element would leave that view's settings
-                    ' Nothing.
-                    settingsDS = thisSetting.view1settings
-                    settingsWalls = thisSetting.view2settings
-                    settingsSketch = thisSetting.view3settings
-                    settingsPressure = thisSetting.view4settings
+                    If thisSetting Is Nothing OrElse thisSetting.view1settings Is Nothing OrElse thisSetting.view2settings Is Nothing OrElse thisSetting.view3settings Is Nothing OrElse thisSetting.view4settings Is Nothing Then
+                        Throw New InvalidDataException("The file does not contain settings for all four views.")
+                    End If
 
                     ' Each view's layers are rebuilt through a fresh entities collection, and its
                     ' layers become the new working collection.
                     layers1 = New CalnotoCad.classEntitiesCollection
                     layers1.importLayersList(thisSetting.view1layers, True, True)
-                    layersDS = layers1.layers
 
                     layers2 = New CalnotoCad.classEntitiesCollection
                     layers2.importLayersList(thisSetting.view2layers, True, True)
-                    layersWalls = layers2.layers
 
                     layers3 = New CalnotoCad.classEntitiesCollection
                     layers3.importLayersList(thisSetting.view3layers, True, True)
-                    layersSketch = layers3.layers
 
                     layers4 = New CalnotoCad.classEntitiesCollection
                     layers4.importLayersList(thisSetting.view4layers, True, True)
+
+                    ' The loaded settings replace the working copies directly rather than being
+                    ' copied, only once every view has been read.
+                    settingsDS = thisSetting.view1settings
+                    settingsWalls = thisSetting.view2settings
+                    settingsSketch = thisSetting.view3settings
+                    settingsPressure = thisSetting.view4settings
+
+                    layersDS = layers1.layers
+                    layersWalls = layers2.layers
+                    layersSketch = layers3.layers
                     layersPressure = layers4.layers
 
                     ' This refreshes the controls without copying from the projects again. Passing
@@ -773,7 +779,7 @@ Namespace DEEPEX2014
                     init(refDS, refWalls, refSketch, refPressure, 0, True)
 
                 Catch ex As Exception
-
+                    MessageBox.Show(Me, "The settings could not be imported: " & ex.Message, "Import Settings XML", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
 
             End If
