@@ -82,10 +82,11 @@ Partial Public Class FRM_DXFview
             Try
 
                 Dim Reader2 As System.Xml.Serialization.XmlSerializer = New System.Xml.Serialization.XmlSerializer(data.GetType())
-                Dim Tr2 As StreamReader = New StreamReader(settingsFileName)
+                Using Tr2 As StreamReader = New StreamReader(settingsFileName)
 
-                data = CType(Reader2.Deserialize(Tr2), DeepXdxfSettings)
-                Tr2.Close()
+                    data = CType(Reader2.Deserialize(Tr2), DeepXdxfSettings)
+                    Tr2.Close()
+                End Using
 
                 Return data
 
@@ -141,10 +142,11 @@ Partial Public Class FRM_DXFview
                                                                             .view4layers = collector.getLayersList(drState4.getProject().entities.layers)}
 
             Dim Writer As System.Xml.Serialization.XmlSerializer = New System.Xml.Serialization.XmlSerializer(toBeSaved.GetType())
-            Dim TrW As StreamWriter = New StreamWriter(settingsFileName)
+            Using TrW As StreamWriter = New StreamWriter(settingsFileName)
 
-            Writer.Serialize(TrW, toBeSaved)
-            TrW.Close()
+                Writer.Serialize(TrW, toBeSaved)
+                TrW.Close()
+            End Using
 
 
             Return True
@@ -201,6 +203,8 @@ Partial Public Class FRM_DXFview
 
             Dim bmp As New Bitmap(imageW, imageH)
             Dim g As Graphics = Graphics.FromImage(bmp)
+            g.Dispose()
+            bmp.Dispose()
             Dim dOen As ListViewItem
             Dim name As String
             If indx = diagramIndex.SupportReactions Then
@@ -298,7 +302,7 @@ Partial Public Class FRM_DXFview
         Me.CheckBoxPresUniform.Checked = drState4.getProject().settings.settingDiagramUniformPressureScale
         Me.CheckBoxRenderAllStagesPressure.Checked = drState4.getProject().settings.settingPressureRenderAllStages
         Me.CheckBoxRenderDiagramsAfterCutoff.Checked = drState4.getProject().settings.settingDiagramRenderAfterCutoff
-        Me.TrackBarCutOffPres.Value = CInt(Math.Min(Me.TrackBarCutOff.Maximum, CDbl(drState4.getProject().settings.settingCutOffDistance)))
+        Me.TrackBarCutOffPres.Value = CInt(Math.Min(Me.TrackBarCutOffPres.Maximum, CDbl(drState4.getProject().settings.settingCutOffDistance)))
         Me.CheckBoxRenderAxesPres.Checked = drState4.getProject().settings.settingsShowElevationAxes
         Me.TrackBarColumnsPres.Value = Math.Min(Math.Max(drState4.getProject().settings.settingPressureColumns, 1), 20)
         Me.LabelColumnsPres.Text = "Number of columns: " & Me.TrackBarColumnsPres.Value.ToString
