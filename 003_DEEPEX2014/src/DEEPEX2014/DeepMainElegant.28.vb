@@ -78,9 +78,9 @@ Partial Public Class DeepMainElegant
                         LePercent = 0
                         ReTo = 100
                         If CurrentPercent > 0 And CurrentPercent <= 1 Then
-                            ' Only the first wall runs the adjustment; later walls reuse its
+                            ' Only the first type-1 wall runs the adjustment; later ones reuse its
                             ' result so one entry is adjusted once, not once per wall.
-                            If i = 0 Then
+                            If FIRSTPercent = 0 Then
                                 ReturnAdjustedValueToPercentage(CurrentPercent)
                                 FIRSTPercent = CurrentPercent
                             Else
@@ -127,7 +127,7 @@ Partial Public Class DeepMainElegant
                         LePercent = 0
                         ReTo = 100
                         If CurrentPercent > 0 And CurrentPercent <= 1 Then
-                            If i = 0 Then
+                            If FIRSTPercent = 0 Then
                                 ReturnAdjustedValueToPercentage(CurrentPercent)
                                 FIRSTPercent = CurrentPercent
                             Else
