@@ -368,7 +368,7 @@ Partial Public Class DeepMainElegant
         Me.CHK_UseSoilBond.Checked = DS.UseSoilBonds
 
         Dim VX As String
-        ' The base text is kept when AutoTiebackMethod is none of the four listed types.
+        ' The base text is kept when AutoTiebackMethod is none of the listed methods.
         VX = RTB_Base.Text
 
         ' Update autoTiebacks
@@ -381,6 +381,12 @@ Partial Public Class DeepMainElegant
                 VX = RTB_AutoToRock.Text
             Case AutoTiebackType.TOEL
                 VX = RTB_AutoToEL.Text
+            Case 4
+                VX = RTB_AutoITA_EQ.Text
+            Case 5
+                VX = RTB_AutoFHWA.Text
+            Case 6
+                VX = RTB_BS8081_1989.Text
         End Select
         RDROP_AutoTB.Text = RDROP_AutoTB.Tag.ToString & " " & VX
 
