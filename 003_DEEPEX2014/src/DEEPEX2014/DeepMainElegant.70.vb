@@ -235,6 +235,7 @@ Partial Public Class DeepMainElegant
                     Case 0
                         Dim frmWizC = New FRM_Wizard(nDesignSection)
                         WizardTabsRegen(nDesignSection, frmWizC.MyProblemType)
+                        frmWizC.Dispose()
                     Case 1
                         Dim frmWiz As New FRM_3D_Wiz_Caterpilar_SOE()
                         If frmWiz.GetVals Then
