@@ -60,14 +60,12 @@ Partial Public Class DeepMainElegant
                 ' run are not drawn or reused while it works.
                 Project3D.DesignSections(nDesignSection).Staging(0).S(MyStage).SlopeSur = New SlidingSurface
                 ' If the selected tab has no entry in tabFormHash, the exception is swallowed and
-                ' the loop is skipped, so no form draws during the search.
+                ' no form draws during the search. Otherwise only the selected one does.
                 Try
-                    tabFormHash(TabControlDesignSection.SelectedTab).DrawDuringAutoSearch = False
-                    ' The loop runs after the line above and sets every form to True, including
-                    ' the selected one.
                     For Each frm In tabFormHash.Values
-                        frm.DrawDuringAutoSearch = True
+                        frm.DrawDuringAutoSearch = False
                     Next
+                    tabFormHash(TabControlDesignSection.SelectedTab).DrawDuringAutoSearch = True
                 Catch ex As Exception
 
                 End Try
@@ -162,10 +160,10 @@ Partial Public Class DeepMainElegant
                 MyBoring = Project3D.DesignSections(nDesignSection).BoringIndex
                 Project3D.DesignSections(nDesignSection).Staging(0).S(MyStage).SlopeSur = New SlidingSurface
                 Try
-                    tabFormHash(TabControlDesignSection.SelectedTab).DrawDuringAutoSearch = False
                     For Each frm In tabFormHash.Values
-                        frm.DrawDuringAutoSearch = True
+                        frm.DrawDuringAutoSearch = False
                     Next
+                    tabFormHash(TabControlDesignSection.SelectedTab).DrawDuringAutoSearch = True
                 Catch ex As Exception
 
                 End Try
@@ -265,10 +263,10 @@ Partial Public Class DeepMainElegant
 
                     Project3D.DesignSections(nDesignSection).Staging(0).S(MyStage).SlopeSur = New SlidingSurface
                     Try
-                        tabFormHash(TabControlDesignSection.SelectedTab).DrawDuringAutoSearch = False
                         For Each frm In tabFormHash.Values
-                            frm.DrawDuringAutoSearch = True
+                            frm.DrawDuringAutoSearch = False
                         Next
+                        tabFormHash(TabControlDesignSection.SelectedTab).DrawDuringAutoSearch = True
                     Catch ex As Exception
 
                     End Try
