@@ -509,10 +509,12 @@ L0:
             End If
 
             ' This box shows either the "not calculated" notice or the active force. If the search
-            ' form is cancelled, both strings stay empty.
-            MsgBox(MyMSG, vbOKOnly, MyTitle)
-            RBTN_Results_Global.Pressed = True
-            DrawMyResults(18) = True
+            ' form is cancelled, both strings stay empty and no box or result toggle follows.
+            If MyMSG <> "" Then
+                MsgBox(MyMSG, vbOKOnly, MyTitle)
+                RBTN_Results_Global.Pressed = True
+                DrawMyResults(18) = True
+            End If
 
         Catch ex As Exception
             MsgBox(ex.ToString)
