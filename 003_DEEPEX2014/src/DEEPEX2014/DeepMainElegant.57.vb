@@ -35,8 +35,7 @@ Partial Public Class DeepMainElegant
             Else
                 Dim AFRM As New FRM_ActiveSearchTest(True)
                 Dim SIDE = AFRM.MySide
-                ' On cancel nothing is analysed, both strings stay empty, and the empty box at 110
-                ' still appears.
+                ' On cancel nothing is analysed, and no box or result toggle follows.
                 If AFRM.GetVals = True Then
                     Dim mySS As New SlidingSurface
                     If (Not (myScratchWriter Is Nothing)) Then myScratchWriter.WriteMSG(lstr(5243) & nDesignSection)
@@ -52,14 +51,13 @@ Partial Public Class DeepMainElegant
                     Project3D.DesignSections(nDesignSection).Staging(0).S(iStage).ActiveCFS.DXstart = AFRM.DXi
                     Project3D.DesignSections(nDesignSection).Staging(0).S(iStage).ActiveCFS.nP = AFRM.Np
                     Try
-                        ' If the selected tab has no entry in tabFormHash, this lookup throws and
-                        ' the loop below is skipped, so no form draws during the search. Otherwise
-                        ' the loop also visits the selected tab's form, so that form ends up True
-                        ' as well.
-                        Me.tabFormHash(TabControlDesignSection.SelectedTab).DrawDuringAutoSearch = False
+                        ' If the selected tab has no entry in tabFormHash, the lookup after the
+                        ' loop throws, so no form draws during the search. Otherwise only the
+                        ' selected tab's form does.
                         For Each MYFORM As FormMainNew In Me.tabFormHash.Values
-                            MYFORM.DrawDuringAutoSearch = True
+                            MYFORM.DrawDuringAutoSearch = False
                         Next
+                        Me.tabFormHash(TabControlDesignSection.SelectedTab).DrawDuringAutoSearch = True
                     Catch ex As Exception
 
                     End Try
@@ -101,6 +99,8 @@ Partial Public Class DeepMainElegant
                     Project3D.DesignSections(nDesignSection).Staging(0).S(iStage).SlopeStabIsCalculated = True
 
 
+                Else
+                    Exit Try
                 End If
             End If
 
