@@ -1755,6 +1755,7 @@ Partial Public Class DeepMainElegant
 
                                         If i < 0 Then
                                             ds = 0
+                                            MyBackUp.BackUpProject(Project3D, 28)
                                             Project3D.Anchors3D.Add(New Anchor3D(True, Project3D))
                                             ds = Project3D.Anchors3D.Count - 1
                                             Project3D.Anchors3D(ds).Name = "Anch3D_" & ds
@@ -1767,12 +1768,6 @@ Partial Public Class DeepMainElegant
                                             Project3D.Anchors3D(ds).IsActive(0) = True
                                             Project3D.Anchors3D(ds).AutoAngle = True
                                             Project3D.Anchors3D(ds).angleZ = 20
-
-                                            ' This backup is taken after the first anchor has been
-                                            ' added, so the snapshot already contains it. The
-                                            ' strut and wale segment branches back up before
-                                            ' adding.
-                                            MyBackUp.BackUpProject(Project3D, 28)
 
                                             Dim frm As New FRM_3DAnchors(Project3D.Anchors3D)
                                             Try
