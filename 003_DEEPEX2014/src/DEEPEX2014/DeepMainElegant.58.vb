@@ -465,11 +465,11 @@ Partial Public Class DeepMainElegant
             Next varvert
 
             step1 = 20
-            ' 21 extra rows of two points, 1 unit either side of the wall centreline, spaced (Top
-            ' - L) / 20 apart.
+            ' 21 extra rows of two points, 1 unit either side of the wall centreline, spaced L / 20
+            ' apart from Top down to Top - L.
             For varvert As Integer = 0 To step1
-                Dim LL As New calnotoCad.sTopoPointType(New calnotoCad.sVertexType(wall0.X + wall0.W / 2.0 - 1.0, varvert / step1 * (wall0.Top - wall0.L)))
-                Dim LR As New calnotoCad.sTopoPointType(New calnotoCad.sVertexType(wall0.X + wall0.W / 2.0 + 1, varvert / step1 * (wall0.Top - wall0.L)))
+                Dim LL As New calnotoCad.sTopoPointType(New calnotoCad.sVertexType(wall0.X + wall0.W / 2.0 - 1.0, wall0.Top - varvert / step1 * wall0.L))
+                Dim LR As New calnotoCad.sTopoPointType(New calnotoCad.sVertexType(wall0.X + wall0.W / 2.0 + 1, wall0.Top - varvert / step1 * wall0.L))
 
                 ' varindex is not reset between loops, so names stay distinct: this loop gives
                 ' "LL141" to "LL161", which could clash with the "LL" names only if the first loop
@@ -489,9 +489,9 @@ Partial Public Class DeepMainElegant
                 wall0 = DS.Staging(1).MyWall
                 step1 = 40
                 For varvert As Integer = 0 To step1
-                    Dim LL As New calnotoCad.sTopoPointType(New calnotoCad.sVertexType(wall0.X, varvert / step1 * (wall0.Top - wall0.L)))
-                    Dim LM As New calnotoCad.sTopoPointType(New calnotoCad.sVertexType(wall0.X + wall0.W / 2.0, varvert / step1 * (wall0.Top - wall0.L)))
-                    Dim LR As New calnotoCad.sTopoPointType(New calnotoCad.sVertexType(wall0.X + wall0.W, varvert / step1 * (wall0.Top - wall0.L)))
+                    Dim LL As New calnotoCad.sTopoPointType(New calnotoCad.sVertexType(wall0.X, wall0.Top - varvert / step1 * wall0.L))
+                    Dim LM As New calnotoCad.sTopoPointType(New calnotoCad.sVertexType(wall0.X + wall0.W / 2.0, wall0.Top - varvert / step1 * wall0.L))
+                    Dim LR As New calnotoCad.sTopoPointType(New calnotoCad.sVertexType(wall0.X + wall0.W, wall0.Top - varvert / step1 * wall0.L))
                     LL.name = "rL" & varindex.ToString
                     LM.name = "rM" & varindex.ToString
                     LR.name = "rR" & varindex.ToString
@@ -504,8 +504,8 @@ Partial Public Class DeepMainElegant
 
                 step1 = 20
                 For varvert As Integer = 0 To step1
-                    Dim LL As New calnotoCad.sTopoPointType(New calnotoCad.sVertexType(wall0.X + wall0.W / 2.0 - 1.0, varvert / step1 * (wall0.Top - wall0.L)))
-                    Dim LR As New calnotoCad.sTopoPointType(New calnotoCad.sVertexType(wall0.X + wall0.W / 2.0 + 1, varvert / step1 * (wall0.Top - wall0.L)))
+                    Dim LL As New calnotoCad.sTopoPointType(New calnotoCad.sVertexType(wall0.X + wall0.W / 2.0 - 1.0, wall0.Top - varvert / step1 * wall0.L))
+                    Dim LR As New calnotoCad.sTopoPointType(New calnotoCad.sVertexType(wall0.X + wall0.W / 2.0 + 1, wall0.Top - varvert / step1 * wall0.L))
 
                     LL.name = "rL1" & varindex.ToString
                     LR.name = "rR1" & varindex.ToString
