@@ -391,6 +391,7 @@ Partial Public Class DeepMainElegant
             DHbasedFS = CDbl(Me.TXT_Tieback_FS_Geo.Text)
             ' The factor is never below 1, so an entry of 0.8 is stored as 1.
             DHbasedFS = Math.Max(DHbasedFS, 1)
+            Me.TXT_Tieback_FS_Geo.Text = DHbasedFS
             Dim oldName As Double
             oldName = Project3D.DesignSections(nDesignSection).Stages(sc).FS_TiebackGEO
             If DHbasedFS = oldName Then Exit Sub
