@@ -53,7 +53,7 @@ namespace DeepExLink
     {
         public string Designation { get; set; } = "";
         public string Interlock { get; set; } = "";
-        public int Shape { get; set; }
+        public string Shape { get; set; } = "";
         public double b { get; set; }
         public double h { get; set; }
         public double Tf { get; set; }
