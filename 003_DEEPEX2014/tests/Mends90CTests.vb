@@ -2,7 +2,7 @@ Imports System.IO
 Imports DEEPEX2014
 
 ''' <summary>
-''' Wall surcharges written to the FE model and the water-table line of the 2D FE plot (issue 90,
+''' Wall surcharges written to the FE model and the water-table line of the 2D FE plot and the sheet piles of the exports (issue 90,
 ''' group c).
 ''' </summary>
 Public Class Mends90CTests
@@ -74,12 +74,17 @@ Public Class Mends90CTests
     End Sub
 
     <Fact>
-    Public Sub ACrossingOnAVerticalEdgeAtAFoundCornerIsListedOnce()
-        ' the line y = x meets the vertical edge (0,0)-(0,2) at the corner (0,0), already found
-        ' from another edge
-        Dim p As New FEM_Plotter
-        Dim xs As New List(Of Double) From {0.0}, ys As New List(Of Double) From {0.0}
-        p.LineToLineIntersec(0.0, 0.0, 0.0, 2.0, 1.0, 0.0, xs, ys)
-        Assert.Equal(1, xs.Count)
+    Public Sub ASheetPileKeepsItsShapeLetterForTheExports()
+        ' the catalogue's shape letter went into an integer and threw, so no sheet-pile wall reached
+        ' the BIM or model export
+        Dim keep As MOD_3D_Project.Project3D_Deep = MOD_3D_Project.Project3D
+        Try
+            MOD_3D_Project.Project3D = New MOD_3D_Project.Project3D_Deep With {.GeneralInfo = New MODprojectInfo.ProjectInformation}
+            Dim sp As New MOD_SheetPiles.SheetPile With {.Shape = "A", .Designation = "AS 500", .h = 0.1, .b = 0.5}
+            Dim T = MOD_DeepLinkProjectGenerator.DeepExToHololensConverter.GetSheetPile(sp, New CalnotoCad.sVertexType(0, 0, 0))
+            Assert.Equal("A", CStr(T.Shape))
+        Finally
+            MOD_3D_Project.Project3D = keep
+        End Try
     End Sub
 End Class
