@@ -444,8 +444,8 @@ Public Class FEMtriaxialResults
 
     End Sub
     Sub import(ByVal dir As String)
-        ' This is set before the file is opened, so it stays True if reading fails.
-        hastriaxialResults = True
+        ' This is cleared before the file is opened and set only once every line has been read.
+        hastriaxialResults = False
         e1.Clear()
         q.Clear()
         ev.Clear()
@@ -453,6 +453,7 @@ Public Class FEMtriaxialResults
         Dim filereader As IO.StreamReader
         Dim line As String()
         filereader = New IO.StreamReader(dir)
+        Try
 
         Do Until filereader.EndOfStream
             ' Each line needs at least four space- or tab-separated numbers: e1, q, ev and e1 -
@@ -464,7 +465,10 @@ Public Class FEMtriaxialResults
             ev.Add(line(2))
             e1_e3.Add(line(3))
         Loop
+        hastriaxialResults = True
+        Finally
         filereader.Dispose()
+        End Try
     End Sub
 
 
