@@ -78,6 +78,10 @@ Namespace DEEPEX2014
 
             Me.matid = matid
             Me.rho = rho
+            ' The interface stays rigid whatever the caller passes (the callers pass False). The
+            ' contact path is not complete: its elements stay active at soil nodes that a stage
+            ' deactivates (the engine then holds them fixed, so they pin the wall), and their
+            ' opening side follows the outline's winding, which is not fixed.
             Me.rigidinterface = True
             Me.percentageinterface = percentageInterface
 
@@ -811,7 +815,7 @@ Namespace DEEPEX2014
                     nodei_b = GetExistingNodeId(wallNodes, midNodes, (wallNodes(nodei).x + wallNodes(nodej).x) / 2, (wallNodes(nodei).y + wallNodes(nodej).y) / 2, cNode) - 1
                     nodej_b = GetExistingNodeId(wallNodes, midNodes, (wallNodes(nodej).x + wallNodes(nodek).x) / 2, (wallNodes(nodej).y + wallNodes(nodek).y) / 2, cNode) - 1
                     nodek_b = GetExistingNodeId(wallNodes, midNodes, (wallNodes(nodek).x + wallNodes(nodei).x) / 2, (wallNodes(nodek).y + wallNodes(nodei).y) / 2, cNode) - 1
-                Catch ex As Exception : End Try
+                Catch ex As Exception : Throw : End Try
 
                 Dim xc = (wallNodes(nodei).x + wallNodes(nodej).x + wallNodes(nodek).x) / 3
                 Dim yc = (wallNodes(nodei).y + wallNodes(nodej).y + wallNodes(nodek).y) / 3
@@ -1035,7 +1039,7 @@ Namespace DEEPEX2014
 
                         End If
 
-                        contactelements.Add(New FEContactElement(eleid, soilNodes(i)(j).id, wallNodes(j).id, soilNodes(i)(j + 1).id, wallNodes(j + 1).id, soilNodes(i)(j + 2).id, wallNodes(j + 2).id, G, L, phi, phi_b, c))
+                        contactelements.Add(New FEContactElement(eleid, soilNodes(i)(j).id, getWallNode(soilNodes(i)(j).x, soilNodes(i)(j).y).id, soilNodes(i)(j + 1).id, getWallNode(soilNodes(i)(j + 1).x, soilNodes(i)(j + 1).y).id, soilNodes(i)(j + 2).id, getWallNode(soilNodes(i)(j + 2).x, soilNodes(i)(j + 2).y).id, G, L, phi, phi_b, c))
 
                         ' update  npn
                         eleid = eleid + 1
@@ -1243,8 +1247,8 @@ Namespace DEEPEX2014
                     If inperimeteR(xa, ya) And inperimeteR(xb, yb) Then
                         If surface.isaboveOrOnSurface(xa, ya, 1) And surface.isaboveOrOnSurface(xb, yb, 0) Then
 
-                            Dim ywa As Double = StageWaterTable.getY(xa, 0)
-                            Dim ywb As Double = StageWaterTable.getY(xb, 1)
+                            Dim ywa As Double = StageWaterTable.getY(xa, 1)
+                            Dim ywb As Double = StageWaterTable.getY(xb, 0)
 
                             If ya < ywa And yb < ywb Then
 
