@@ -246,22 +246,22 @@ Friend Class FEsupportbaseslab
     Public Overrides Sub createRigidcConnections(Supports As List(Of FE_Support), Supportelements As List(Of FE_support_element))
         Dim i As Integer
 
-        ' If either tag is empty, no connection node ids are looked up.
-        If connectiontag1 = "" Or connectiontag2 = "" Then Exit Sub
+        ' An empty tag leaves its connection node id unset; with both empty nothing is looked up.
+        If connectiontag1 = "" And connectiontag2 = "" Then Exit Sub
         For i = 0 To Supports.Count - 1
             ' Tags are compared case-insensitively. A match among the support elements, found in
             ' the next loop, overrides a match found here.
-            If Supports(i).tag.ToUpper = connectiontag1.ToUpper Then support1_nodeid = Supports(i).getNode(xo, yo).id : Exit For
+            If connectiontag1 <> "" AndAlso Supports(i).tag.ToUpper = connectiontag1.ToUpper Then support1_nodeid = Supports(i).getNode(xo, yo).id : Exit For
         Next
         For i = 0 To Supportelements.Count - 1
-            If Supportelements(i).tag.ToUpper = connectiontag1.ToUpper Then support1_nodeid = Supportelements(i).getNode(xf, yf).id : Exit For
+            If connectiontag1 <> "" AndAlso Supportelements(i).tag.ToUpper = connectiontag1.ToUpper Then support1_nodeid = Supportelements(i).getNode(xo, yo).id : Exit For
         Next
 
         For i = 0 To Supports.Count - 1
-            If Supports(i).tag.ToUpper = connectiontag2.ToUpper Then support2_nodeid = Supports(i).getNode(xo, yo).id : Exit For
+            If connectiontag2 <> "" AndAlso Supports(i).tag.ToUpper = connectiontag2.ToUpper Then support2_nodeid = Supports(i).getNode(xf, yf).id : Exit For
         Next
         For i = 0 To Supportelements.Count - 1
-            If Supportelements(i).tag.ToUpper = connectiontag2.ToUpper Then support2_nodeid = Supportelements(i).getNode(xf, yf).id : Exit For
+            If connectiontag2 <> "" AndAlso Supportelements(i).tag.ToUpper = connectiontag2.ToUpper Then support2_nodeid = Supportelements(i).getNode(xf, yf).id : Exit For
         Next
     End Sub
     Public Overrides Sub record(outputFile)
