@@ -451,9 +451,10 @@ Partial Public Class FRM_3DWallItem
     End Sub
 
     Private Sub ButtonOpenNewForm_Click(sender As Object, e As EventArgs) Handles ButtonOpenNewForm.Click
-        Dim newForm As New FRM_3DWallItemNew(Me.CommandLine, 0, 0)
-        ' Opened modally, so this form waits until the new item form closes.
-        newForm.ShowDialog()
+        Using newForm As New FRM_3DWallItemNew(Me.CommandLine, 0, 0)
+            ' Opened modally, so this form waits until the new item form closes.
+            newForm.ShowDialog()
+        End Using
     End Sub
 End Class
 End Namespace
