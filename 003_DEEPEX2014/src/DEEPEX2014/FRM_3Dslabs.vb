@@ -1721,7 +1721,7 @@ Public Class FRM_3Dslabs
 
         Try
 
-            Dim ir = DGV_LinearLoads.CurrentRow.Index
+            Dim ir = e.Row.Index
 
             S3D(j).MyLinearLoads.RemoveAt(ir)
 
