@@ -128,7 +128,7 @@ Partial Public Class FRM_3DStruts
             CBX_GNode2.SelectedIndex = N2
         Catch ex As Exception
             CBX_GNode2.SelectedIndex = 0
-            STR3D(i).N2 = 0
+            If i >= 0 Then STR3D(i).N2 = 0
         End Try
         CBX_WS2.Enabled = False
         CBX_WS2_N.Enabled = False
