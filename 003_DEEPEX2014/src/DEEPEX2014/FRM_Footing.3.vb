@@ -306,12 +306,12 @@ Partial Friend Class FRM_Footing
     End Sub
 
     ''' <summary>
-    ''' This runs before the grid drops the row, so the list entry at the current row is removed
+    ''' This runs before the grid drops the row, so the list entry at the deleted row is removed
     ''' first. Errors are swallowed and leave the list as it was.
     ''' </summary>
     Private Sub DVG_AREALOADS_UserDeletingRow(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DGV_AreaLoads.UserDeletingRow
         Try
-            Dim iRow As Integer = DGV_AreaLoads.CurrentRow.Index
+            Dim iRow As Integer = e.Row.Index
             tempFT.MyAreaLoads.RemoveAt(iRow)
         Catch ex As Exception
 
