@@ -238,15 +238,15 @@ Public Class FRM_Bench
 
 
     ''' <summary>
-    ''' Rejects empty, non-numeric and negative text. CLng rounds, so "-0.4" passes as 0. A value
-    ''' too large for Long throws, and callers show that as the error.
+    ''' Rejects empty, non-numeric and negative text. CDbl keeps the fraction, so "-0.4" is
+    ''' rejected too.
     ''' </summary>
     Private Sub ValidatePositiveNumber(ByVal sender As Object)
         If sender.Text.Length = 0 Then
             Throw New Exception("This is a required field")
         End If
 
-        Dim num As Long
+        Dim num As Double
         Dim v As String
         Dim isnum As Boolean
 
@@ -255,7 +255,7 @@ Public Class FRM_Bench
         If isnum = False Then
             Throw New Exception("Enter a numeric value")
         ElseIf isnum = True Then
-            num = CLng(sender.Text)
+            num = CDbl(sender.Text)
             If num < 0 Then
                 Throw New Exception("Enter a positive value")
             End If
