@@ -3,7 +3,8 @@ Imports DEEPEX2014
 
 ''' <summary>
 ''' Mends of issue 90, group f: what the user enters in the breakwater wizard, the area load
-''' dialog, the bench slope boxes and the anchor-to-beam transfer reaches the data it edits.
+''' dialog, the bench slope boxes, the anchor-to-beam transfer and the wall segment editor reaches
+''' the data it edits.
 ''' </summary>
 Public Class Mends90FTests
     Private Const BF As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
@@ -89,6 +90,25 @@ Public Class Mends90FTests
             Assert.Equal(Math.Round(MOD_3D_Project.Project3D.Tiebacks(0).AllSTR * 500, MOD_3D_Project.Project3D.GeneralInfo.RoundF), B.Fall)
             Assert.True(B.Fall > 0)
             Assert.Equal(10.0, B.tf)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub WallSegmentConnectionFixityChosenInTheEditorIsKeptOnOk()
+        Dim X As New Xml.XmlDocument
+        Dim N = X.CreateElement("forms")
+        X.AppendChild(N)
+        Using f As New FRM_3dWallSegment(X, N)
+            ' start: free to rotate, end: fixed rotation
+            CType(FormHandlersTests.M(f, "CBX_CON_StartFIX"), ComboBox).SelectedIndex = 2
+            CType(FormHandlersTests.M(f, "CBX_CON_EndFIX"), ComboBox).SelectedIndex = 1
+            Dim WP As New MOD_WallPerimeters.WallPerimeter(False, MOD_3D_Project.Project3D)
+            WP.SEGS.Add(New MOD_WallPerimeters.WallSegment("T"))
+            Dim args As Object() = {WP.SEGS(0), WP}
+            f.GetType.GetMethod("GetMyForm", BF).Invoke(f, args)
+            Dim W = CType(args(0), MOD_WallPerimeters.WallSegment)
+            Assert.Equal(2, CInt(W.FEMConnectStart.TYPE))
+            Assert.Equal(1, CInt(W.FEMConnectEND.TYPE))
         End Using
     End Sub
 End Class
