@@ -411,7 +411,7 @@ Partial Public Class FRM_ConcreteSectionsNew
         Select Case W1.Type
             ' The Select keys on the type W1 held on entry, because DRP_Type.Tag is only written
             ' to W1.Type further down. Circular types read H from TXT_R, timber from TXT_Dtimber,
-            ' and the remaining non-rectangular types from TXT_D.
+            ' and the remaining types from TXT_D.
             Case 4, 8, 7, 9 'circles
                 W1.H = TXT_R.Text 'R
             Case 10 'timber
@@ -422,6 +422,7 @@ Partial Public Class FRM_ConcreteSectionsNew
                 ' feeds both fields.
                 W1.Bf = TXT_Bw.Text
                 W1.Tw = TXT_Bw.Text
+                W1.H = TXT_D.Text
             Case Else 'rectangular and Tshaped
                 W1.H = TXT_D.Text
         End Select
@@ -587,7 +588,7 @@ Partial Public Class FRM_ConcreteSectionsNew
         Sel = LST_ConcreteSections.SelectedIndex
         ' When only one section exists nothing is deleted, so the list always keeps at least one
         ' section.
-        If Nsect > 0 Then
+        If Nsect > 0 AndAlso Sel >= 0 Then
             ' Each later section is copied one slot down from Sel onward before the last slot is
             ' dropped.
             For i = Sel To Nsect - 1
