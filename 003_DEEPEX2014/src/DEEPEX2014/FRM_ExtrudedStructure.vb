@@ -282,8 +282,9 @@ Public Class FRM_ExtrudedStructure
         ' so it starts from them.
         If CBX_BuildingClassProfile.SelectedIndex = 0 Then Return
         ext.CategoryScore.UseProfile = CBX_BuildingClassProfile.SelectedIndex - 1
-        ext.CategoryScore.OverallScore = CDbl(TXT_OverallScore.Text)
-        ext.CategoryScore.InitialDamageScore = CDbl(TXT_InitialScore.Text)
+        Dim Score As Double
+        If Double.TryParse(TXT_OverallScore.Text, Score) Then ext.CategoryScore.OverallScore = Score
+        If Double.TryParse(TXT_InitialScore.Text, Score) Then ext.CategoryScore.InitialDamageScore = Score
         Dim Form1 As FRM_BuildingDamageClassProfile
         Dim NewBuildingTypr As Integer
 
@@ -300,8 +301,9 @@ Public Class FRM_ExtrudedStructure
 
     Private Sub BTN_GEN_REC_LIMITS_Click(sender As Object, e As EventArgs) Handles BTN_GEN_REC_LIMITS.Click
         ' The typed scores are stored first because SetActionLimits reads them from CategoryScore.
-        ext.CategoryScore.OverallScore = CDbl(TXT_OverallScore.Text)
-        ext.CategoryScore.InitialDamageScore = CDbl(TXT_InitialScore.Text)
+        Dim Score As Double
+        If Double.TryParse(TXT_OverallScore.Text, Score) Then ext.CategoryScore.OverallScore = Score
+        If Double.TryParse(TXT_InitialScore.Text, Score) Then ext.CategoryScore.InitialDamageScore = Score
         Call BuildingDamageClassProfileCalculator.SetActionLimits(ext.CategoryScore, CBX_BuildingType.SelectedIndex, ext.BasicDisplacementLimits, ext.StrainActionLimits, P3.BuildingScoreDisplacementLimitProfiles, P3.StrainRecommendationMonitoringCategoryLists)
 
         Call UpdateDGVbasicLimits(DGV_BASICS, ext.BasicDisplacementLimits)
