@@ -24,9 +24,13 @@ Partial Public Class FRM_UserConcreteSection
         End Select
     End Sub
 
+    Private deletingUserRowIndex As Integer = -1
+    Private Sub DGV_User_RowDeleting(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DGV_User.UserDeletingRow
+        deletingUserRowIndex = e.Row.Index
+    End Sub
     Private Sub DGV_User_RowDeleted(sender As Object, e As DataGridViewRowEventArgs) Handles DGV_User.UserDeletedRow
         On Error Resume Next
-        MyC1.DeleteUserReinforcementLayer(DGV_User.CurrentRow.Index)
+        MyC1.DeleteUserReinforcementLayer(deletingUserRowIndex)
 
         UpdateUserGrid(MyC1, DGV_User)
 
