@@ -198,6 +198,7 @@ Err1:
         On Error Resume Next
         Dim n As Integer = DGR_SteelBeams.CurrentRow.Index
         MyC1.SteelBMS.RemoveAt(n)
+        ResetDetailedSection()
 
         SCL = DetailSec.SetDrawScale(0, 0, PIC_Draw1.Height, PIC_Draw1.Width, LocalInfo)
 
