@@ -207,8 +207,7 @@ Partial Class FRM_CPT
 
 
     ''' <summary>
-    ''' This assumes a log is selected. MyCPT and LST_CPT share indices, and SelectedIndex -1 fails
-    ''' before the Try.
+    ''' MyCPT and LST_CPT share indices. With no log selected (SelectedIndex -1) nothing is stored.
     ''' </summary>
     Private Sub TXT_Z_Validated(sender As Object, e As EventArgs) Handles TXT_Z.Validated
         ErrorProvider1.SetError(CType(sender, Control), "")
@@ -216,6 +215,7 @@ Partial Class FRM_CPT
         Dim NEWTEXT As String = sender.TEXT
         n = LST_CPT.SelectedIndex
 
+    If n < 0 Then Exit Sub
     MyCPT.Item(n).z = sender.Text
 
     Try
@@ -232,6 +232,7 @@ End Sub
     Dim NEWTEXT As String = sender.TEXT
     n = LST_CPT.SelectedIndex
 
+    If n < 0 Then Exit Sub
     MyCPT.Item(n).x = sender.Text
 
     Try
@@ -248,6 +249,7 @@ End Sub
     Dim NEWTEXT As String = sender.TEXT
     n = LST_CPT.SelectedIndex
 
+    If n < 0 Then Exit Sub
     MyCPT.Item(n).y = sender.Text
 
     Try
@@ -264,6 +266,7 @@ End Sub
         Dim NEWTEXT As String = sender.text
         n = LST_CPT.SelectedIndex
         ' The text is stored as entered. Any number conversion is left to the WaterDepth property.
+        If n < 0 Then Exit Sub
         MyCPT.Item(n).WaterDepth = sender.Text
 
         Try
@@ -303,6 +306,7 @@ End Sub
         Dim n As Integer
         Dim NEWTEXT As String = sender.text
         n = LST_CPT.SelectedIndex
+        If n < 0 Then Exit Sub
         MyCPT.Item(n).Test_Depth = sender.Text
 
         Try
