@@ -101,6 +101,8 @@ Partial Public Class FRM_COST
             End If
         Catch ex As Exception
 
+            MsgBox(ex.ToString)
+
         End Try
 
 
@@ -141,6 +143,8 @@ Partial Public Class FRM_COST
 
             End If
         Catch ex As Exception
+
+            MsgBox(ex.ToString)
 
         End Try
 
@@ -183,6 +187,8 @@ Partial Public Class FRM_COST
             End If
         Catch ex As Exception
 
+            MsgBox(ex.ToString)
+
         End Try
 
         Try
@@ -221,6 +227,8 @@ Partial Public Class FRM_COST
 
             End If
         Catch ex As Exception
+
+            MsgBox(ex.ToString)
 
         End Try
 
@@ -261,6 +269,8 @@ Partial Public Class FRM_COST
 
             End If
         Catch ex As Exception
+
+            MsgBox(ex.ToString)
 
         End Try
 
