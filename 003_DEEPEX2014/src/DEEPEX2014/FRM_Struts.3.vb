@@ -594,9 +594,7 @@ Partial Public Class FRM_Struts
         End If
 
         If MyIsNumber Then
-            Dim MyValue As Long
-            ' The text is converted to a whole Long before the sign test, so a fraction is rounded
-            ' first; "-0.4" becomes 0 and passes.
+            Dim MyValue As Double
             MyValue = sender.Text
             If MyValue < 0 Then
                 Throw New Exception("Enter a positive value")
