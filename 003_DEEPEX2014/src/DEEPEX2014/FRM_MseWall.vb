@@ -298,7 +298,7 @@ Public Class FRM_MseWall
         ' Late-bound sender.Text needs a control that exposes Text.
         If sender.Text.Length = 0 Then Throw New Exception("This is a required field")
 
-        Dim EntryAsNumber As Long
+        Dim EntryAsNumber As Double
         Dim EntryAsText As String
         Dim IsNumber As Boolean
         EntryAsText = sender.Text
@@ -309,8 +309,6 @@ Public Class FRM_MseWall
         End If
 
         If IsNumber = True Then
-            ' Assigning to Long rounds the value, so only the rounded number is checked: -0.4
-            ' becomes 0 and passes.
             EntryAsNumber = sender.Text
             If EntryAsNumber < 0 Then
                 Throw New Exception("Enter a positive value")
