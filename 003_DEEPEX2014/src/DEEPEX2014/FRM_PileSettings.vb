@@ -119,7 +119,7 @@ Public Class FRM_PileSettings
         If test = False Then
             Throw New Exception("Enter a numeric value")
         End If
-        Dim MyVal As Long
+        Dim MyVal As Double
         If test = True Then
             MyVal = sender.Text
             If MyVal < 0 Then
