@@ -105,6 +105,7 @@ Public Class FRM_CustomPressures
             End Try
             ' This runs only after OK, even if the write above failed and was reported.
             ExamineAllLinks(nSectionCur, Project3D.DesignSections)
+            UpdateBitmapsNow(Project3D.DesignSections, False, nSectionCur)
         End If
 
     End Sub
@@ -153,6 +154,7 @@ Public Class FRM_CustomPressures
                 MsgBox(ex.ToString, MsgBoxStyle.OkOnly, MyProgName & ": ERROR")
             End Try
             ExamineAllLinks(nSectionCur, Project3D.DesignSections)
+            UpdateBitmapsNow(Project3D.DesignSections, False, nSectionCur)
         End If
     End Sub
 
@@ -199,6 +201,7 @@ Public Class FRM_CustomPressures
                 MsgBox(ex.ToString, MsgBoxStyle.OkOnly, MyProgName & ": ERROR")
             End Try
             ExamineAllLinks(nSectionCur, Project3D.DesignSections)
+            UpdateBitmapsNow(Project3D.DesignSections, False, nSectionCur)
         End If
     End Sub
 
