@@ -647,7 +647,11 @@ SkipClicks:
             If Asc(e.KeyChar) < 48 Or Asc(e.KeyChar) > 57 Then
                 e.Handled = True
 
-                HScrollBar2.Value = CInt(txtbox_lengthbottom.Text)
+                Try
+                    HScrollBar2.Value = CInt(txtbox_lengthbottom.Text)
+                Catch ex As Exception
+
+                End Try
             End If
         End If
 
@@ -671,7 +675,11 @@ SkipClicks:
         If Asc(e.KeyChar) <> 8 Then
             If Asc(e.KeyChar) < 48 Or Asc(e.KeyChar) > 57 Then
                 e.Handled = True
-                HScrollBar3.Value = CInt(Txtbox_Transparency.Text)
+                Try
+                    HScrollBar3.Value = CInt(Txtbox_Transparency.Text)
+                Catch ex As Exception
+
+                End Try
             End If
         End If
 
