@@ -326,10 +326,13 @@ Partial Public Class FRM_DrawPlanNew
         MyHeight = Me.Height - MyYo - MyYsp
         currentContext = BufferedGraphicsManager.Current
         Dim bg As BufferedGraphics
+        Dim windowG As Graphics = Nothing
         ' If the off-screen buffer cannot be allocated, this frame is skipped without drawing.
         Try
-            bg = currentContext.Allocate(Me.CreateGraphics, Me.DisplayRectangle)
+            windowG = Me.CreateGraphics
+            bg = currentContext.Allocate(windowG, Me.DisplayRectangle)
         Catch ex As Exception
+            If windowG IsNot Nothing Then windowG.Dispose()
             Return
         End Try
         Dim G = bg.Graphics
@@ -384,6 +387,8 @@ Partial Public Class FRM_DrawPlanNew
         DrawTemporaryItems(G, Project3D.DesignSections(nSectionCur), iStage, myG, MyXo, MyYo, 1, 1, Project3D)
         ' The whole frame is copied to the screen in one step from the off-screen buffer.
         bg.Render()
+        bg.Dispose()
+        windowG.Dispose()
     End Sub
 
     Private Sub TLB_Zoom_Click_1(sender As Object, e As EventArgs)
