@@ -231,10 +231,10 @@ Partial Public Class DeepMainElegant
             Dim nAnalysis As Integer = Project3D.DesignSections(nDesignSection).StageCur
             Using t As New FRM_TableResults(nDesignSection, nWall, nAnalysis)
 
-            ' Releasing the toggle before the modal dialog opens makes it behave like a push
-            ' button, so it never stays pressed after the table closes.
-            RBTN_Results_Tables.Pressed = False
-            t.ShowDialog()
+                ' Releasing the toggle before the modal dialog opens makes it behave like a push
+                ' button, so it never stays pressed after the table closes.
+                RBTN_Results_Tables.Pressed = False
+                t.ShowDialog()
             End Using
         Catch ex As Exception
 
