@@ -624,31 +624,31 @@ L0:
             MySWlog.StartFile(num)
             Try
 
-            ' SheetPileList is shared through the type. It is cleared before and after each run,
-            ' so no results carry over between runs.
-            ModelOptimizer.SheetPileList.Clear()
+                ' SheetPileList is shared through the type. It is cleared before and after each run,
+                ' so no results carry over between runs.
+                ModelOptimizer.SheetPileList.Clear()
 
-            Dim model As New ModelOptimizer
-
-
-            Dim ds As Double = msp.DepthStart
-            Dim de As Double = msp.DepthEnd
-            Dim dsn As Double = msp.DepthStep
-
-            model.OptionControlDisplacements = msp.OptControlDX
-            model.LimitDxMax = msp.LimitDX
+                Dim model As New ModelOptimizer
 
 
-            model.MultiThread = msp.MultiThread
-            model.BatchSize = msp.BatchSize
+                Dim ds As Double = msp.DepthStart
+                Dim de As Double = msp.DepthEnd
+                Dim dsn As Double = msp.DepthStep
 
-            Project3D.DesignSections(num).ModelOptOptions.CopySupportVariations(model)
+                model.OptionControlDisplacements = msp.OptControlDX
+                model.LimitDxMax = msp.LimitDX
 
-            model.OptimizeWallMode = ModelOptimizeOptions.OptimizeWallMode
 
-            ' The selected tab must be a key in tabFormHash, otherwise the lookup throws. This
-            ' runs on the current section, not its parent.
-            model.OptimizetModel(Project3D.DesignSections(num), ds, de, dsn, num, TXT_Anal_PRG, TXT_CalgMSG, ProgressBar1, 0, tabFormHash(TabControlDesignSection.SelectedTab), True, MySWlog, Project3D)
+                model.MultiThread = msp.MultiThread
+                model.BatchSize = msp.BatchSize
+
+                Project3D.DesignSections(num).ModelOptOptions.CopySupportVariations(model)
+
+                model.OptimizeWallMode = ModelOptimizeOptions.OptimizeWallMode
+
+                ' The selected tab must be a key in tabFormHash, otherwise the lookup throws. This
+                ' runs on the current section, not its parent.
+                model.OptimizetModel(Project3D.DesignSections(num), ds, de, dsn, num, TXT_Anal_PRG, TXT_CalgMSG, ProgressBar1, 0, tabFormHash(TabControlDesignSection.SelectedTab), True, MySWlog, Project3D)
 
             Finally
                 MySWlog.CloseFile()
