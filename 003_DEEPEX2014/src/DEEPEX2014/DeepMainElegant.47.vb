@@ -331,11 +331,7 @@ Partial Public Class DeepMainElegant
             End Try
             Try
                 OpenFileDialog1.Reset()
-                If LangNumber = 1 Then
-                    OpenFileDialog1.InitialDirectory = fold
-                Else
-                    OpenFileDialog1.InitialDirectory = fold
-                End If
+                OpenFileDialog1.InitialDirectory = fold
                 OpenFileDialog1.FileName = OpenFileDialog1.InitialDirectory
             Catch ex As Exception
 
