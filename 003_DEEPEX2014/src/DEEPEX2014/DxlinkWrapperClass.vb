@@ -1091,7 +1091,7 @@ Partial Public Class DxLinkWrapperClass
             Dim a As Double = sheet.Alpha
             Dim tf As Double = sheet.Tf
             Dim ttw As Double = sheet.Tw
-            Dim typ As String = CStr(sheet.Shape)
+            Dim typ As String = sheet.Shape
             Dim part0, part1 As CalnotoCad.sVertexType
             ' IUS = 1 selects the first pair of scale constants; any other unit system selects the
             ' second pair.
