@@ -332,8 +332,8 @@ Partial Public Class DeepMainElegant
         TOG_INCL_SHOW_FITTEDDX.Pressed = InclinometerMomentResult.ShowDXfitted
         TOG_SHOW_INCL_STAGE_MOMENT.Pressed = InclinometerMomentResult.ShowMstage
         ' This sets the raw type as an index when it is within the eight entries.
-        ' UpdateDrawSiteMasterPlanViewOpts below then sets the
-        ' combo again from the mapped DisplacementType, so its value is the one that remains.
+        ' UpdateDrawSiteMasterPlanViewOpts below then sets the combo again from the mapped
+        ' DisplacementType, so its value is the one that remains.
         If InclinoViewer.TYPE_GRAPH < 8 Then CBX_DisplacementType.SelectedIndex = InclinoViewer.TYPE_GRAPH
         CHK_ShowDisplacements.Checked = InclinoViewer.ShowDX
         UpdateDrawSiteMasterPlanViewOpts()
