@@ -119,7 +119,7 @@ Partial Public Class DeepMainElegant
         Try
             ' Switching transparency on or off redraws, but only for a calculated section.
             ShowTransparentModel = BTN_ShowTransparent.Pressed
-            If (Project3D.DesignSections(nDesignSection).IsCalculated = True) Then refreshViews()
+            If Project3D.DesignSections(nDesignSection).IsCalculated Then refreshViews()
         Catch ex As Exception
         End Try
 
