@@ -453,22 +453,19 @@ Public Class FEMtriaxialResults
         Dim filereader As IO.StreamReader
         Dim line As String()
         filereader = New IO.StreamReader(dir)
-        Try
-
-        Do Until filereader.EndOfStream
-            ' Each line needs at least four space- or tab-separated numbers: e1, q, ev and e1 -
-            ' e3. A blank line has no columns and throws.
-            line = filereader.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
-            e1.Add(line(0))
-            ' q is stored with its sign reversed.
-            q.Add(-line(1))
-            ev.Add(line(2))
-            e1_e3.Add(line(3))
-        Loop
-        hastriaxialResults = True
-        Finally
-        filereader.Dispose()
-        End Try
+        Using filereader
+            Do Until filereader.EndOfStream
+                ' Each line needs at least four space- or tab-separated numbers: e1, q, ev and e1 -
+                ' e3. A blank line has no columns and throws.
+                line = filereader.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
+                e1.Add(line(0))
+                ' q is stored with its sign reversed.
+                q.Add(-line(1))
+                ev.Add(line(2))
+                e1_e3.Add(line(3))
+            Loop
+            hastriaxialResults = True
+        End Using
     End Sub
 
 
