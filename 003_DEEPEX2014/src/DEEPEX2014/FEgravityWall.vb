@@ -806,16 +806,14 @@ Namespace DEEPEX2014
                 Dim nodej_b As Integer
                 Dim nodek_b As Integer
 
-                Try
-                    nodei = meshTriangles(i).node1 - 1
-                    nodej = meshTriangles(i).node2 - 1
-                    nodek = meshTriangles(i).node3 - 1
+                nodei = meshTriangles(i).node1 - 1
+                nodej = meshTriangles(i).node2 - 1
+                nodek = meshTriangles(i).node3 - 1
 
-                    ' The −1 turns the 1-based node id into an index into wallNodes.
-                    nodei_b = GetExistingNodeId(wallNodes, midNodes, (wallNodes(nodei).x + wallNodes(nodej).x) / 2, (wallNodes(nodei).y + wallNodes(nodej).y) / 2, cNode) - 1
-                    nodej_b = GetExistingNodeId(wallNodes, midNodes, (wallNodes(nodej).x + wallNodes(nodek).x) / 2, (wallNodes(nodej).y + wallNodes(nodek).y) / 2, cNode) - 1
-                    nodek_b = GetExistingNodeId(wallNodes, midNodes, (wallNodes(nodek).x + wallNodes(nodei).x) / 2, (wallNodes(nodek).y + wallNodes(nodei).y) / 2, cNode) - 1
-                Catch ex As Exception : Throw : End Try
+                ' The −1 turns the 1-based node id into an index into wallNodes.
+                nodei_b = GetExistingNodeId(wallNodes, midNodes, (wallNodes(nodei).x + wallNodes(nodej).x) / 2, (wallNodes(nodei).y + wallNodes(nodej).y) / 2, cNode) - 1
+                nodej_b = GetExistingNodeId(wallNodes, midNodes, (wallNodes(nodej).x + wallNodes(nodek).x) / 2, (wallNodes(nodej).y + wallNodes(nodek).y) / 2, cNode) - 1
+                nodek_b = GetExistingNodeId(wallNodes, midNodes, (wallNodes(nodek).x + wallNodes(nodei).x) / 2, (wallNodes(nodek).y + wallNodes(nodei).y) / 2, cNode) - 1
 
                 Dim xc = (wallNodes(nodei).x + wallNodes(nodej).x + wallNodes(nodek).x) / 3
                 Dim yc = (wallNodes(nodei).y + wallNodes(nodej).y + wallNodes(nodek).y) / 3
