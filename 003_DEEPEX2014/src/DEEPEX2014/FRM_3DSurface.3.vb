@@ -431,14 +431,14 @@ Partial Public Class FRM_3DSurface
     Dim i As Integer = e.RowIndex
     If DGV_STAGE_TOPO.Rows(i).IsNewRow Then Exit Sub
     Try
-    Select Case e.ColumnIndex
-      Case 0
-        S3D(nsel).StageTopo(nStageSel).TopoPoints.Points(i).X = DGV_STAGE_TOPO.Item(0, i).Value
-      Case 1
-        S3D(nsel).StageTopo(nStageSel).TopoPoints.Points(i).Y = DGV_STAGE_TOPO.Item(1, i).Value
-      Case 2
-        S3D(nsel).StageTopo(nStageSel).TopoPoints.Points(i).Z = DGV_STAGE_TOPO.Item(2, i).Value
-    End Select
+      Select Case e.ColumnIndex
+        Case 0
+          S3D(nsel).StageTopo(nStageSel).TopoPoints.Points(i).X = DGV_STAGE_TOPO.Item(0, i).Value
+        Case 1
+          S3D(nsel).StageTopo(nStageSel).TopoPoints.Points(i).Y = DGV_STAGE_TOPO.Item(1, i).Value
+        Case 2
+          S3D(nsel).StageTopo(nStageSel).TopoPoints.Points(i).Z = DGV_STAGE_TOPO.Item(2, i).Value
+      End Select
     Catch ex As Exception
     End Try
   End Sub
