@@ -380,13 +380,12 @@ Public Class FRM_AnchorDataBase
         Dim answ = MsgBox(S1, MsgBoxStyle.YesNo, "Warning: Select design strength")
         If answ = MsgBoxResult.Yes Then
             TB.Fmax = Tult
-            TB.Fall = Math.Round(Project3D.Tiebacks(0).AllSTR * TB.Fmax, Project3D.GeneralInfo.RoundF)
             Fu = Fult
         Else
             TB.Fmax = Tyield
-            TB.Fall = Math.Round(Project3D.Tiebacks(0).AllSTR * TB.Fmax, Project3D.GeneralInfo.RoundF)
             Fu = Fy
         End If
+        TB.Fall = Math.Round(Project3D.Tiebacks(0).AllSTR * TB.Fmax, Project3D.GeneralInfo.RoundF)
         TB.Fy = Fu
         TB.E = Project3D.RebarSteel(0).E
     End Sub
