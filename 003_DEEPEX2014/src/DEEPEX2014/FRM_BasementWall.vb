@@ -166,34 +166,21 @@ Public Class FRM_BasementWall
         End If
     End Sub
     Private Sub GetFRM(ByRef o As BasementWall)
-        ' CDbl throws on non-numeric text, so all numbers are read before anything is written.
-        Dim x1, y1, x2, y2, th, zt, zb As Double
-        Try
-            x1 = CDbl(Me.TXT_X1.Text)
-            y1 = CDbl(Me.TXT_Y1.Text)
-            x2 = CDbl(Me.TXT_X2.Text)
-            y2 = CDbl(Me.TXT_Y2.Text)
-            th = CDbl(TXT_THICK.Text)
-            zt = CDbl(TXT_Z.Text)
-            zb = CDbl(TXT_Zbase.Text)
-        Catch ex As Exception
-            MsgBox("Invalid numeric value. The wall was not changed.")
-            Return
-        End Try
         o.NAME = Me.TXT_Name.Text
 
         o.NodeDefinitionMode = Me.CBX_NodeMode.SelectedIndex
 
-        o.N1.X = x1
-        o.N1.Y = y1
-        o.N2.X = x2
-        o.N2.Y = y2
+        ' BTNOk_Click has already checked that CDbl reads every one of these boxes.
+        o.N1.X = CDbl(Me.TXT_X1.Text)
+        o.N1.Y = CDbl(Me.TXT_Y1.Text)
+        o.N2.X = CDbl(Me.TXT_X2.Text)
+        o.N2.Y = CDbl(Me.TXT_Y2.Text)
         ' The tag is cleared first, so it keeps a value only in segment mode with both a perimeter
         ' and a segment chosen.
         o.WallSegmentTag = ""
-        o.THICK = th
-        o.ZTOP = zt
-        o.ZBASE = zb
+        o.THICK = CDbl(TXT_THICK.Text)
+        o.ZTOP = CDbl(TXT_Z.Text)
+        o.ZBASE = CDbl(TXT_Zbase.Text)
         Select Case Me.CBX_NodeMode.SelectedIndex
             Case = 1
                 Dim idxW As Integer = Me.CBX_WallPerimeter.SelectedIndex - 1
