@@ -487,7 +487,8 @@ Partial Public Class FRM_COST
             ' project uses another system.
             Ctemp.UnitSystem = 1
             Open_Default_GeneralCost(Ctemp, filename, Cur, file_units)
-            ' A file that cannot be opened is reported inside, leaves Cur empty and Ctemp in project units.
+            ' A file that cannot be opened is reported inside and leaves Cur empty; Ctemp then goes
+            ' back to the project's units, as nothing was read to convert.
             If Cur.DES Is Nothing Then Ctemp.UnitSystem = Project3D.GeneralInfo.UnitSystem
         Catch ex As Exception
             Ctemp.UnitSystem = Project3D.GeneralInfo.UnitSystem
