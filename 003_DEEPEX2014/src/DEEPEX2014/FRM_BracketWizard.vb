@@ -67,7 +67,6 @@ Public Class FRM_BracketWizard
             UpdateStrutCombo(CBX_STRUT)
             Dim prev = Project3D.Struts.GetUpperBound(0)
             ind = Math.Min(prev, ind)
-            If ind > prev Then ind = prev
             CBX_STRUT.SelectedIndex = ind
         End If
     End Sub
