@@ -417,7 +417,7 @@ SkipClicks:
         End Try
         myBuffer.Render()
         myBuffer.Dispose()
-        If windowG IsNot Nothing Then windowG.Dispose()
+        windowG.Dispose()
     End Sub
 
     Private Sub Form_Paint(sender As Object, pe As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
