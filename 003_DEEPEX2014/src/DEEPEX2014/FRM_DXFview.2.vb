@@ -85,7 +85,6 @@ Partial Public Class FRM_DXFview
                 Using Tr2 As StreamReader = New StreamReader(settingsFileName)
 
                     data = CType(Reader2.Deserialize(Tr2), DeepXdxfSettings)
-                    Tr2.Close()
                 End Using
 
                 Return data
@@ -145,7 +144,6 @@ Partial Public Class FRM_DXFview
             Using TrW As StreamWriter = New StreamWriter(settingsFileName)
 
                 Writer.Serialize(TrW, toBeSaved)
-                TrW.Close()
             End Using
 
 
