@@ -265,8 +265,8 @@ End Sub
         Dim n As Integer
         Dim NEWTEXT As String = sender.text
         n = LST_CPT.SelectedIndex
-        ' The text is stored as entered. Any number conversion is left to the WaterDepth property.
         If n < 0 Then Exit Sub
+        ' The text is stored as entered. Any number conversion is left to the WaterDepth property.
         MyCPT.Item(n).WaterDepth = sender.Text
 
         Try
