@@ -586,8 +586,8 @@ Partial Public Class FRM_ConcreteSectionsNew
 
         Nsect = MyC1.GetUpperBound(0)
         Sel = LST_ConcreteSections.SelectedIndex
-        ' When only one section exists nothing is deleted, so the list always keeps at least one
-        ' section.
+        ' When only one section exists, or none is selected, nothing is deleted, so the list always
+        ' keeps at least one section.
         If Nsect > 0 AndAlso Sel >= 0 Then
             ' Each later section is copied one slot down from Sel onward before the last slot is
             ' dropped.
