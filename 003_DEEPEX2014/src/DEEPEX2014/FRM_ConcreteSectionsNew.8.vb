@@ -450,7 +450,8 @@ recalcError:
         If sidx < 0 Then Exit Sub
         Dim N As Integer = MyC1(sidx).PRS.PrestressStrands.Count
         Dim nL As New ReinforcementLayer
-        ' The new strand layer takes its bar R from the material selected in the combo.
+        ' The new strand layer takes its bar R from the material selected in the combo, or from
+        ' the first material when none is selected.
         nL.R = PrestressedReinforcements(Math.Max(CBX_MAT_TYPE_PRESTRESS.SelectedIndex, 0)).R
         MyC1(sidx).PRS.PrestressStrands.Add(nL)
         UpdatePrestressUserGrid(MyC1(sidx), DGV_PrestressedBars)
