@@ -102,13 +102,7 @@ Partial Public Class FRM_3DWaleSegment
             If Me.CHK_ApplyOffsetToAll.Checked = True Then
                 ' The wall offset is spread only to segments on the same wall perimeter as the
                 ' edited one, not to every segment.
-                Dim idx_wp As Integer = Project3D.WaleSegments(indx).WP_Index
-                For i = 0 To Project3D.WaleSegments.Count - 1
-                    If Project3D.WaleSegments.Item(i).WP_Index = idx_wp Then
-                        Project3D.WaleSegments.Item(i).OffsetFromWallType = Me.CBX_OffsetTypeFromWall.SelectedIndex
-                        Project3D.WaleSegments.Item(i).OffsetFromWall = TXT_OffsetWall.Text
-                    End If
-                Next
+                ApplyOffsetToPerimeter(Project3D.WaleSegments(indx).WP_Index)
             End If
             ' Brackets are handled after all apply-to-all changes, so they see the final offsets.
             ' The flag lets the call know offsets changed on the whole perimeter.
@@ -125,6 +119,18 @@ Partial Public Class FRM_3DWaleSegment
 
         End If
 
+    End Sub
+
+    ''' <summary>
+    ''' Gives every segment on wall perimeter idx_wp the offset type and offset of this form.
+    ''' </summary>
+    Private Sub ApplyOffsetToPerimeter(idx_wp As Integer)
+        For i = 0 To Project3D.WaleSegments.Count - 1
+            If Project3D.WaleSegments.Item(i).WP_Index = idx_wp Then
+                Project3D.WaleSegments.Item(i).OffsetFromWallType = Me.CBX_OffsetTypeFromWall.SelectedIndex
+                Project3D.WaleSegments.Item(i).OffsetFromWall = TXT_OffsetWall.Text
+            End If
+        Next
     End Sub
 
     ''' <summary>
@@ -183,13 +189,7 @@ Partial Public Class FRM_3DWaleSegment
 
             WLS.CopyTo(WaleSeg, True, Project3D)
             If Me.CHK_ApplyOffsetToAll.Checked = True Then
-                Dim idx_wp As Integer = WLS.WP_Index
-                For i = 0 To Project3D.WaleSegments.Count - 1
-                    If Project3D.WaleSegments.Item(i).WP_Index = idx_wp Then
-                        Project3D.WaleSegments.Item(i).OffsetFromWallType = Me.CBX_OffsetTypeFromWall.SelectedIndex
-                        Project3D.WaleSegments.Item(i).OffsetFromWall = TXT_OffsetWall.Text
-                    End If
-                Next
+                ApplyOffsetToPerimeter(WLS.WP_Index)
             End If
             ' Brackets and connections are only regenerated for segments that have an index in the
             ' project list.
