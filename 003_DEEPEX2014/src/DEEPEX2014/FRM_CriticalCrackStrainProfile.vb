@@ -26,14 +26,12 @@ Public Class FRM_CriticalCrackStrainProfile
         ' Fügen Sie Initialisierungen nach dem InitializeComponent()-Aufruf hinzu.
         InitFormLocale(Me)
         tempC.AddRange(CriticalCrackingStrainProfiles)
-        ' Keeps the critical strains so that Cancel can put them back.
-        Dim oldCrit As New List(Of Double())
+        ' Keeps a copy of each profile so that Cancel can put its values back.
+        Dim kept As New List(Of CriticalCrackingStrainProfile)
         For Each prof As CriticalCrackingStrainProfile In tempC
-            Dim V(prof.ModeOfDeformation.Count - 1) As Double
-            For r As Integer = 0 To V.Length - 1
-                V(r) = prof.ModeOfDeformation(r).eCrit
-            Next
-            oldCrit.Add(V)
+            Dim copy As CriticalCrackingStrainProfile = Nothing
+            prof.CopyTo(copy)
+            kept.Add(copy)
         Next
         COL_Type.Items.AddRange(CriticalCrackingStrainProfile.ModeDescribeS)
         UpdateCBXlist()
@@ -52,13 +50,9 @@ Public Class FRM_CriticalCrackStrainProfile
             CriticalCrackingStrainProfiles.Clear()
             CriticalCrackingStrainProfiles.AddRange(tempC)
         Else
-            ' The profiles in tempC are shared, so the kept critical strains are written back.
+            ' The profiles in tempC are shared, so the kept copies are written back into them.
             For pIdx As Integer = 0 To tempC.Count - 1
-                For r As Integer = 0 To oldCrit(pIdx).Length - 1
-                    Dim tmpDef As DeformationModeBuilding = tempC(pIdx).ModeOfDeformation(r)
-                    tmpDef.eCrit = oldCrit(pIdx)(r)
-                    tempC(pIdx).ModeOfDeformation(r) = tmpDef
-                Next
+                kept(pIdx).CopyTo(tempC(pIdx))
             Next
 
         End If
