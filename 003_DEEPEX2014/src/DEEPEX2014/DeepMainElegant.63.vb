@@ -331,10 +331,10 @@ Partial Public Class DeepMainElegant
         TOG_InclinometerStageSelectDX.Pressed = InclinometerMomentResult.ShowDXstage
         TOG_INCL_SHOW_FITTEDDX.Pressed = InclinometerMomentResult.ShowDXfitted
         TOG_SHOW_INCL_STAGE_MOMENT.Pressed = InclinometerMomentResult.ShowMstage
-        ' This sets the raw type as an index when it is within the eight entries.
+        ' This sets the raw type as an index when the combo has that entry.
         ' UpdateDrawSiteMasterPlanViewOpts below then sets the combo again from the mapped
         ' DisplacementType, so its value is the one that remains.
-        If InclinoViewer.TYPE_GRAPH < 8 Then CBX_DisplacementType.SelectedIndex = InclinoViewer.TYPE_GRAPH
+        If InclinoViewer.TYPE_GRAPH < CBX_DisplacementType.Items.Count Then CBX_DisplacementType.SelectedIndex = InclinoViewer.TYPE_GRAPH
         CHK_ShowDisplacements.Checked = InclinoViewer.ShowDX
         UpdateDrawSiteMasterPlanViewOpts()
         UpdateConstructionTimeLineViewOptions()
