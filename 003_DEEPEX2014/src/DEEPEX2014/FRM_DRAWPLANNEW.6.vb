@@ -78,10 +78,7 @@ Partial Public Class FRM_DrawPlanNew
                             Beep()
                             Ans = MsgBox(MS, MsgBoxStyle.YesNo, MyProgName & ": WARNING")
                             If Ans <> MsgBoxResult.Yes Then
-                                SEL_T = -1
-                                Object_Dragging = False
-                                PictureBox1.Visible = False
-                                Exit Try
+                                Exit Select
                             Else
                                 IsCalculated = False
                                 ' Results are reset through the stage 0 soil list of the current
@@ -139,10 +136,7 @@ Partial Public Class FRM_DrawPlanNew
                             Beep()
                             Ans = MsgBox(MS, MsgBoxStyle.YesNo, MyProgName & ":  WARNING")
                             If Ans <> MsgBoxResult.Yes Then
-                                Object_Dragging = False
-                                PictureBox1.Visible = False
-                                SEL_T = -1
-                                Exit Try
+                                Exit Select
                             Else
                                 IsCalculated = False
                                 ResetCalculated(Project3D.DesignSections(nSectionCur).Staging(0).S, 0, True)
@@ -160,8 +154,8 @@ Partial Public Class FRM_DrawPlanNew
                             Project3D.Borings(SEL_N).Y = Yclicked
                         End If
                 End Select
-                ' The drag state is cleared when the Select finishes; an Exit Try above skips
-                ' these lines and clears it itself.
+                ' The drag state is cleared when the Select finishes, also after an Exit Select
+                ' above.
                 Object_Dragging = False
                 PictureBox1.Visible = False
                 SEL_T = -1
