@@ -199,10 +199,6 @@ Partial Public Class FRM_DXFview
                              diagramIndex.SoilPressure,
                              diagramIndex.SupportReactions} 'define the order of appearance
 
-            Dim bmp As New Bitmap(imageW, imageH)
-            Dim g As Graphics = Graphics.FromImage(bmp)
-            g.Dispose()
-            bmp.Dispose()
             Dim dOen As ListViewItem
             Dim name As String
             If indx = diagramIndex.SupportReactions Then
