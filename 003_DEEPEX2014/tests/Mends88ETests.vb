@@ -14,14 +14,14 @@ Public Class Mends88ETests
     End Sub
 
     ''' <summary>A form built as the localisation export builds it: controls only, no dialog.</summary>
-    Private Shared Function Build(Of T As Form)() As T
+    Friend Shared Function Build(Of T As Form)() As T
         Dim X As New Xml.XmlDocument
         Dim N = X.CreateElement("forms")
         X.AppendChild(N)
         Return CType(Activator.CreateInstance(GetType(T), X, N), T)
     End Function
 
-    Private Shared Sub CallPrivate(f As Object, name As String, ParamArray args As Object())
+    Friend Shared Sub CallPrivate(f As Object, name As String, ParamArray args As Object())
         f.GetType.GetMethod(name, BF).Invoke(f, args)
     End Sub
 
