@@ -8,18 +8,10 @@ Imports DEEPEX2014
 Public Class Mends90GTests
     Private Const BF As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
 
-    ''' <summary>A form built as the localisation export builds it: controls only, no dialog.</summary>
-    Private Shared Function Build(Of T As Form)() As T
-        Dim X As New Xml.XmlDocument
-        Dim N = X.CreateElement("forms")
-        X.AppendChild(N)
-        Return CType(Activator.CreateInstance(GetType(T), X, N), T)
-    End Function
-
     <Fact>
     Public Sub CostWellsStandardDepthTypedIsStored()
         ' the box was overwritten with the stored value, so the typed 30 never reached the cost
-        Using f = Build(Of FRM_COST)()
+        Using f = Mends88ETests.Build(Of FRM_COST)()
             For Each n In {"TXT_Well_INST", "TXT_Well_MAT", "TXT_Pump_INST", "TXT_Pumps_N", "TXT_Pumps_Nwell", "TXT_Well_SP", "TXT_Well_N"}
                 CType(FormHandlersTests.M(f, n), TextBox).Text = "1"
             Next
@@ -44,7 +36,7 @@ Public Class Mends90GTests
     <Fact>
     Public Sub CptEditedLogNameIsStored()
         ' the name box was refilled from the log before it was read, so the edit was lost
-        Using f = Build(Of FRM_CPT)()
+        Using f = Mends88ETests.Build(Of FRM_CPT)()
             f.TXT_Name.Text = "CPT north"
             For Each t In {f.TXT_WaterDepth, f.TXT_TestDepth, f.TXT_Z, f.TXT_X, f.TXT_Y}
                 t.Text = "0"
@@ -59,7 +51,7 @@ Public Class Mends90GTests
     Public Sub CrewAreaWithNonNumericFirstAreaIsRefusedNotThrown()
         ' the 0% area box was converted before the Try, so its bad text escaped the handler
         Dim start As New FormHandlersTests()
-        Using f = Build(Of FRM_Crews)()
+        Using f = Mends88ETests.Build(Of FRM_Crews)()
             For Each pair In {({"TXT_EX_E0", "TXT_EX_E1"}), ({"TXT_SUP_E0", "TXT_SUP_E1"})}
                 CType(FormHandlersTests.M(f, pair(0)), Control).Text = "abc"
                 Dim box = CType(FormHandlersTests.M(f, pair(1)), Control)
