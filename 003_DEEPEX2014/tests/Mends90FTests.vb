@@ -47,10 +47,7 @@ Public Class Mends90FTests
 
     <Fact>
     Public Sub BenchSlopeSteeperThan70DegreesIsClampedTo70AtTheGivenH()
-        Dim X As New Xml.XmlDocument
-        Dim N = X.CreateElement("forms")
-        X.AppendChild(N)
-        Using f As New FRM_Bench(X, N)
+        Using f = Mends88ETests.Build(Of FRM_Bench)()
             Dim H = CType(FormHandlersTests.M(f, "TXT_H1"), TextBox), V = CType(FormHandlersTests.M(f, "TXT_V1"), TextBox)
             ' V/H = 5 is about 79 degrees; with H = 2 the 70 degree limit gives V = 2 tan 70
             H.Text = "2"
@@ -62,9 +59,6 @@ Public Class Mends90FTests
 
     <Fact>
     Public Sub AnchorPassedToBeamWithUltimateStrengthSetsAllowableForceAndFlange()
-        Dim X As New Xml.XmlDocument
-        Dim N = X.CreateElement("forms")
-        X.AppendChild(N)
         ' answers Yes (ultimate strength) to the question the transfer asks
         Dim tm As New Timer With {.Interval = 200}
         AddHandler tm.Tick, Sub()
@@ -75,7 +69,7 @@ Public Class Mends90FTests
                                     Next
                                 Next
                             End Sub
-        Using f As New FRM_AnchorDataBase(X, N)
+        Using f = Mends88ETests.Build(Of FRM_AnchorDataBase)()
             f.Dout = 40 : f.Di = 20 : f.Anet = 942 : f.Tult = 500 : f.Tyield = 400 : f.Fult = 800 : f.Fy = 640
             f.MyName = "Bar 40"
             Dim TB As Object = New MOD_SteelBeams.SteelBeam
@@ -95,10 +89,7 @@ Public Class Mends90FTests
 
     <Fact>
     Public Sub WallSegmentConnectionFixityChosenInTheEditorIsKeptOnOk()
-        Dim X As New Xml.XmlDocument
-        Dim N = X.CreateElement("forms")
-        X.AppendChild(N)
-        Using f As New FRM_3dWallSegment(X, N)
+        Using f = Mends88ETests.Build(Of FRM_3dWallSegment)()
             ' start: free to rotate, end: fixed rotation
             CType(FormHandlersTests.M(f, "CBX_CON_StartFIX"), ComboBox).SelectedIndex = 2
             CType(FormHandlersTests.M(f, "CBX_CON_EndFIX"), ComboBox).SelectedIndex = 1
