@@ -27,10 +27,7 @@ Public Class Mends88FTests
 
     <Fact>
     Public Sub SteelGridStrengthHeaderIsItsOwn()
-        Dim doc As New Xml.XmlDocument
-        Dim node = doc.CreateElement("forms")
-        doc.AppendChild(node)
-        Using f As New FRM_SteelGridDatabase(doc, node)
+        Using f = Mends88ETests.Build(Of FRM_SteelGridDatabase)()
             f.UpdateUnits()
             Dim h2 = f.DGV.Columns(2).HeaderText, h4 = f.DGV.Columns(4).HeaderText
             ' column 4 keeps its own header, not column 2's with a second unit
