@@ -394,10 +394,14 @@ Partial Public Class FRM_RT_Wall
         DrawAbutmentPlan(PBX_PLAN)
         DrawAbutmentPlan(PBX_QUAY)
     End Sub
-    Private iPileRowDeleting As Integer = -1
+    ''' <summary>
+    ''' The index of the row a user deletes from the piles, quay or blocks grid. UserDeletedRow
+    ''' gives the row with index -1, as it has left the grid by then.
+    ''' </summary>
+    Private iRowDeleting As Integer = -1
 
-    Private Sub DGV_PILES_UserDeletingRow(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DGV_PILES.UserDeletingRow
-        iPileRowDeleting = e.Row.Index
+    Private Sub DGV_UserDeletingRow(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DGV_PILES.UserDeletingRow, DGV_QUAY.UserDeletingRow, DGV_Blocks.UserDeletingRow
+        iRowDeleting = e.Row.Index
     End Sub
 
     Private Sub DVG_Piles_UserDeletedRow(sender As Object, e As DataGridViewRowEventArgs) Handles DGV_PILES.UserDeletedRow
@@ -412,7 +416,7 @@ Partial Public Class FRM_RT_Wall
         ' step with the grid rows. With no current row left the fixed-piles box is hidden.
         If Me.DGV_PILES.CurrentRow Is Nothing Then Me.CHK_PilesAreFixed.Visible = False
 
-        Rtemp.Piles.RemoveAt(iPileRowDeleting)
+        Rtemp.Piles.RemoveAt(iRowDeleting)
 
     End Sub
     Private Sub CHK_PilesAreFixed_CheckedChanged(sender As Object, e As EventArgs) Handles CHK_PilesAreFixed.Click
@@ -488,17 +492,11 @@ Partial Public Class FRM_RT_Wall
         End Select
 
     End Sub
-    Private iQuayRowDeleting As Integer = -1
-
-    Private Sub DGV_QUAY_UserDeletingRow(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DGV_QUAY.UserDeletingRow
-        iQuayRowDeleting = e.Row.Index
-    End Sub
-
     Private Sub DGV_QUAY_UserDeletedRow(sender As Object, e As DataGridViewRowEventArgs) Handles DGV_QUAY.UserDeletedRow
 
         ' The deleted row's index removes the zone at the same position.
-        Dim i As Integer = iQuayRowDeleting
-        iQuayRowDeleting = -1
+        Dim i As Integer = iRowDeleting
+        iRowDeleting = -1
 
         If i < 0 Then Exit Sub
 
