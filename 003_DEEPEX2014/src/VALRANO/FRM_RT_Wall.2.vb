@@ -88,16 +88,10 @@ Partial Public Class FRM_RT_Wall
 
     End Sub
 
-    Private iBlockRowDeleting As Integer = -1
-
-    Private Sub DGV_Blocks_UserDeletingRow(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DGV_Blocks.UserDeletingRow
-        iBlockRowDeleting = e.Row.Index
-    End Sub
-
     Private Sub dgv_blocks_row_Deleted(ByVal sender As Object, e As DataGridViewRowEventArgs) Handles DGV_Blocks.UserDeletedRow
         ' The deleted row's index, taken before deletion; the current row is gone or another one.
-        Dim iTemp As Integer = iBlockRowDeleting
-        iBlockRowDeleting = -1
+        Dim iTemp As Integer = iRowDeleting
+        iRowDeleting = -1
         If iTemp < 0 Then Exit Sub
         Rtemp.Blocks.RemoveAt(iTemp)
 
