@@ -119,9 +119,7 @@ Partial Friend Class FRM_SensitivityAnalysis
             cell1.Value = cell1.Items(0)
             Dim v As Double = DSref.SensitivityAna.stringToVariable(cell0.Value, cell1.Value)
             DGV.Rows(row_index).Cells(2).Value = v
-            ' Ranges start at ±10% of the current value: for v = 200, min is 180 and max is 220.
-            DGV.Rows(row_index).Cells(3).Value = Math.Min(0.9 * v, 1.1 * v)
-            DGV.Rows(row_index).Cells(4).Value = Math.Max(0.9 * v, 1.1 * v)
+            SetRangeAround(DGV.Rows(row_index), v)
 
         ElseIf row_index >= 0 And col_index = 1 Then
             DGV.Rows(row_index).Cells(1).Value = cmbbox.SelectedItem
@@ -129,8 +127,7 @@ Partial Friend Class FRM_SensitivityAnalysis
             Dim cell1 As DataGridViewComboBoxCell = DGV.Rows(row_index).Cells(1)
             Dim v As Double = DSref.SensitivityAna.stringToVariable(cell0.Value, cell1.Value)
             DGV.Rows(row_index).Cells(2).Value = v
-            DGV.Rows(row_index).Cells(3).Value = Math.Min(0.9 * v, 1.1 * v)
-            DGV.Rows(row_index).Cells(4).Value = Math.Max(0.9 * v, 1.1 * v)
+            SetRangeAround(DGV.Rows(row_index), v)
         End If
 
     End Sub
@@ -153,8 +150,16 @@ Partial Friend Class FRM_SensitivityAnalysis
 
         Dim v As Double = DSref.SensitivityAna.stringToVariable(cell0.Value, cell1.Value)
         DGV.Rows(DGV.Rows.Count - 1).Cells(2).Value = v
-        DGV.Rows(DGV.Rows.Count - 1).Cells(3).Value = Math.Min(0.9 * v, 1.1 * v)
-        DGV.Rows(DGV.Rows.Count - 1).Cells(4).Value = Math.Max(0.9 * v, 1.1 * v)
+        SetRangeAround(DGV.Rows(DGV.Rows.Count - 1), v)
+    End Sub
+
+    ''' <summary>
+    ''' Ranges start at ±10% of the current value, the smaller bound as min: for v = 200, min is
+    ''' 180 and max is 220; for v = -200, min is -220 and max is -180.
+    ''' </summary>
+    Private Shared Sub SetRangeAround(ByVal row As DataGridViewRow, ByVal v As Double)
+        row.Cells(3).Value = Math.Min(0.9 * v, 1.1 * v)
+        row.Cells(4).Value = Math.Max(0.9 * v, 1.1 * v)
     End Sub
 
     Private Sub BTN_deleteVar_Click(sender As Object, e As EventArgs) Handles BTN_deleteVar.Click
