@@ -8,7 +8,8 @@ Imports DEEPEX2014
 ''' </summary>
 Public Class Mends90DTests
 
-    Private Shared Function Written(act As Action(Of StreamWriter)) As String()
+    ''' <summary>The lines that act writes, blank ones left out.</summary>
+    Friend Shared Function Written(act As Action(Of StreamWriter)) As String()
         Dim ms As New MemoryStream
         Dim w As New StreamWriter(ms)
         act(w)
