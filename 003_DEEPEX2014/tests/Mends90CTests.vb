@@ -1,4 +1,3 @@
-Imports System.IO
 Imports DEEPEX2014
 
 ''' <summary>
@@ -21,12 +20,8 @@ Public Class Mends90CTests
     End Function
 
     Private Shared Function Written(ld As DistributedLoadWall, walls As List(Of FEwall), stg As Integer) As String()
-        Dim ms As New MemoryStream
-        Dim w As New StreamWriter(ms)
-        ld.activateLoad(1.0, walls, New List(Of FEgravityWall), -1, 0, w, stg)
-        w.Flush()
+        Dim lines = Mends90DTests.Written(Sub(w) ld.activateLoad(1.0, walls, New List(Of FEgravityWall), -1, 0, w, stg))
         ' element id and the vertical intensities at its two ends
-        Dim lines = Text.Encoding.UTF8.GetString(ms.ToArray).Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
         Return lines.Select(Function(l) l.Split(" "c)).Select(Function(t) t(1) & " " & CDbl(t(4)) & " " & CDbl(t(5))).ToArray
     End Function
 
