@@ -1,4 +1,3 @@
-Imports System.IO
 Imports DEEPEX2014
 
 ''' <summary>
@@ -50,11 +49,7 @@ Public Class Mends88CTests
         Dim slab As New FE_slabFooting(0.0, 0.0, 2.0, 0.0, 0.5, 30000000.0, 0.5, 0.01, -1, -1, {0.0}, 0, 0, False)
         Dim id = 10
         slab.FindAddNodes(id, nodes, New List(Of FEwall), New List(Of FEgravityWall), New List(Of FEgravityWall))
-        Dim ms As New MemoryStream
-        Dim w As New StreamWriter(ms)
-        slab.activateElements(w, 0)
-        w.Flush()
-        Dim lines = Text.Encoding.UTF8.GetString(ms.ToArray).Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+        Dim lines = Mends90DTests.Written(Sub(w) slab.activateElements(w, 0))
         ' each slab node stands over the soil node it was made from
         For Each l In lines
             Dim t = l.Split(" "c)
