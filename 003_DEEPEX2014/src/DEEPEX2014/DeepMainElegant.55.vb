@@ -489,10 +489,7 @@ L0:
                     ' which receives it to fill.
                     Project3D.DesignSections(nDesignSection).Staging(0).S(i).SlopeSur = New SlidingSurface
                     Try
-                        For Each frm In tabFormHash.Values
-                            frm.DrawDuringAutoSearch = False
-                        Next
-                        tabFormHash.Item(TabControlDesignSection.SelectedTab).DrawDuringAutoSearch = True
+                        DrawOnlySelectedViewDuringSearch()
                     Catch ex As Exception
                     End Try
 

@@ -33,6 +33,18 @@ Namespace DEEPEX2014
 Partial Public Class DeepMainElegant
     Inherits Form
 
+    ''' <summary>
+    ''' Lets only the selected tab's view draw during an automatic search: every view is switched
+    ''' off, then the selected one on. A selected tab with no view in tabFormHash throws after the
+    ''' views are off, so none draws.
+    ''' </summary>
+    Private Sub DrawOnlySelectedViewDuringSearch()
+        For Each frm As FormMainNew In tabFormHash.Values
+            frm.DrawDuringAutoSearch = False
+        Next
+        tabFormHash(TabControlDesignSection.SelectedTab).DrawDuringAutoSearch = True
+    End Sub
+
     Private Sub BTN_TEST_Active_Custom_Click(sender As Object, e As EventArgs) Handles BTN_TEST_ACTIVE_CUSTOM.Click
         Dim MyMsg, MyMsgt As String
 
@@ -62,10 +74,7 @@ Partial Public Class DeepMainElegant
                 ' If the selected tab has no entry in tabFormHash, the exception is swallowed and
                 ' no form draws during the search. Otherwise only the selected one does.
                 Try
-                    For Each frm In tabFormHash.Values
-                        frm.DrawDuringAutoSearch = False
-                    Next
-                    tabFormHash(TabControlDesignSection.SelectedTab).DrawDuringAutoSearch = True
+                    DrawOnlySelectedViewDuringSearch()
                 Catch ex As Exception
 
                 End Try
@@ -160,10 +169,7 @@ Partial Public Class DeepMainElegant
                 MyBoring = Project3D.DesignSections(nDesignSection).BoringIndex
                 Project3D.DesignSections(nDesignSection).Staging(0).S(MyStage).SlopeSur = New SlidingSurface
                 Try
-                    For Each frm In tabFormHash.Values
-                        frm.DrawDuringAutoSearch = False
-                    Next
-                    tabFormHash(TabControlDesignSection.SelectedTab).DrawDuringAutoSearch = True
+                    DrawOnlySelectedViewDuringSearch()
                 Catch ex As Exception
 
                 End Try
@@ -263,10 +269,7 @@ Partial Public Class DeepMainElegant
 
                     Project3D.DesignSections(nDesignSection).Staging(0).S(MyStage).SlopeSur = New SlidingSurface
                     Try
-                        For Each frm In tabFormHash.Values
-                            frm.DrawDuringAutoSearch = False
-                        Next
-                        tabFormHash(TabControlDesignSection.SelectedTab).DrawDuringAutoSearch = True
+                        DrawOnlySelectedViewDuringSearch()
                     Catch ex As Exception
 
                     End Try

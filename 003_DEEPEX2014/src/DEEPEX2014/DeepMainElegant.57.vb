@@ -51,13 +51,10 @@ Partial Public Class DeepMainElegant
                     Project3D.DesignSections(nDesignSection).Staging(0).S(iStage).ActiveCFS.DXstart = AFRM.DXi
                     Project3D.DesignSections(nDesignSection).Staging(0).S(iStage).ActiveCFS.nP = AFRM.Np
                     Try
-                        ' If the selected tab has no entry in tabFormHash, the lookup after the
-                        ' loop throws, so no form draws during the search. Otherwise only the
-                        ' selected tab's form does.
-                        For Each MYFORM As FormMainNew In Me.tabFormHash.Values
-                            MYFORM.DrawDuringAutoSearch = False
-                        Next
-                        Me.tabFormHash(TabControlDesignSection.SelectedTab).DrawDuringAutoSearch = True
+                        ' If the selected tab has no entry in tabFormHash, this throws, so no
+                        ' form draws during the search. Otherwise only the selected tab's form
+                        ' does.
+                        DrawOnlySelectedViewDuringSearch()
                     Catch ex As Exception
 
                     End Try
