@@ -368,26 +368,9 @@ Partial Public Class DeepMainElegant
         Me.CHK_UseSoilBond.Checked = DS.UseSoilBonds
 
         Dim VX As String
-        ' The base text is kept when AutoTiebackMethod is none of the listed methods.
-        VX = RTB_Base.Text
-
-        ' Update autoTiebacks
-        Select Case DS.AutoTiebackMethod
-            Case AutoTiebackType.Italian
-                VX = RTB_AutoItalian.Text
-            Case AutoTiebackType.Canadian
-                VX = RTB_AutoCanadian.Text
-            Case AutoTiebackType.TOROCK
-                VX = RTB_AutoToRock.Text
-            Case AutoTiebackType.TOEL
-                VX = RTB_AutoToEL.Text
-            Case 4
-                VX = RTB_AutoITA_EQ.Text
-            Case 5
-                VX = RTB_AutoFHWA.Text
-            Case 6
-                VX = RTB_BS8081_1989.Text
-        End Select
+        ' Update autoTiebacks. The base text is shown when AutoTiebackMethod is none of the
+        ' listed methods.
+        VX = AutoTiebackMethodText(DS.AutoTiebackMethod)
         RDROP_AutoTB.Text = RDROP_AutoTB.Tag.ToString & " " & VX
 
         Me.CHK_Schedule_Use.Checked = DS.Stages(SN).UseAutoSchedule

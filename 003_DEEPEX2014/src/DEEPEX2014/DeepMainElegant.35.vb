@@ -445,6 +445,30 @@ Partial Public Class DeepMainElegant
         AutoTBOptionClick(6)
     End Sub
 
+    ''' <summary>
+    ''' The text of the auto-tieback option for a stored method. The base button's text is the
+    ''' default: it applies to -1 and to any stored value that has no Case below.
+    ''' </summary>
+    Private Function AutoTiebackMethodText(method As Integer) As String
+        Select Case method
+            Case 0
+                Return RTB_AutoItalian.Text
+            Case 1
+                Return RTB_AutoCanadian.Text
+            Case 2
+                Return RTB_AutoToRock.Text
+            Case 3
+                Return RTB_AutoToEL.Text
+            Case 4
+                Return RTB_AutoITA_EQ.Text
+            Case 5
+                Return RTB_AutoFHWA.Text
+            Case 6
+                Return RTB_BS8081_1989.Text
+        End Select
+        Return RTB_Base.Text
+    End Function
+
     Private Sub AutoTBOptionClick(index As Integer)
 
         Dim txt As String
@@ -461,28 +485,9 @@ Partial Public Class DeepMainElegant
         End Try
 
 
-        ' The base button's text is the default. It applies to -1 and to any stored value that has
-        ' no Case below.
-        txt = RTB_Base.Text
-        ' This switches on the stored method, not on index, so the label matches what the section
+        ' This reads the stored method, not index, so the label matches what the section
         ' actually holds.
-        Select Case Project3D.DesignSections(markSection).AutoTiebackMethod
-            Case 0
-                txt = RTB_AutoItalian.Text
-            Case 1
-                txt = RTB_AutoCanadian.Text
-            Case 2
-                txt = RTB_AutoToRock.Text
-            Case 3
-                txt = RTB_AutoToEL.Text
-            Case 4
-                txt = RTB_AutoITA_EQ.Text
-            Case 5
-                txt = RTB_AutoFHWA.Text
-            Case 6
-                txt = RTB_BS8081_1989.Text
-
-        End Select
+        txt = AutoTiebackMethodText(Project3D.DesignSections(markSection).AutoTiebackMethod)
 
 
         ' The label is the drop-down's Tag, a space, then the option text. This line is outside
