@@ -827,17 +827,15 @@ Public Class FEM_Plotter
                 checkaddonlynewXY(xi, yi, x2, y2)
 
             End If
-        ElseIf Math.Round(y2, 8) = Math.Round(y1, 8) Then 'horizontal line
-            ' A horizontal edge meets x = xo at height y1. This point is added only when xo lies
-            ' between x1 and x2.
-            If Math.Round(xo, 8) >= Math.Round(Math.Min(x1, x2), 8) And Math.Round(xo, 8) <= Math.Round(Math.Max(x1, x2), 8) Then
+        ElseIf Math.Round(xo, 8) >= Math.Round(Math.Min(x1, x2), 8) And Math.Round(xo, 8) <= Math.Round(Math.Max(x1, x2), 8) Then
+            ' Any other edge meets x = xo only when xo lies between x1 and x2.
+            If Math.Round(y2, 8) = Math.Round(y1, 8) Then 'horizontal line
+                ' A horizontal edge meets x = xo at height y1.
                 checkaddonlynewXY(xi, yi, xo, y1)
-            End If
-        Else
-            Dim m As Double = (y2 - y1) / (x2 - x1)
-            Dim q As Double = y1 - x1 * (y2 - y1) / (x2 - x1)
-            Dim yf As Double = m * xo + q
-            If Math.Round(xo, 8) >= Math.Round(Math.Min(x1, x2), 8) And Math.Round(xo, 8) <= Math.Round(Math.Max(x1, x2), 8) Then
+            Else
+                Dim m As Double = (y2 - y1) / (x2 - x1)
+                Dim q As Double = y1 - x1 * (y2 - y1) / (x2 - x1)
+                Dim yf As Double = m * xo + q
                 checkaddonlynewXY(xi, yi, xo, yf)
             End If
         End If
