@@ -2717,9 +2717,7 @@ Partial Public Class DxLinkWrapperClass
                 Dim sb As New CalnotoCad.sSimpleBlock(layerName, "ByLayer")
 
                 For Each blk As CalnotoCad.sSimpleBlock In renderDiagram(insPnt, axis, Laxis, horDim, 1, txtHt, "GRAPHS", True, True, False, True)
-                    For Each ent As CalnotoCad.sEntityGeneric In blk.entities
-                        sb.addEntity(ent, False)
-                    Next
+                    sb.importFromSimpleBlock(blk)
                 Next
                 Return sb
             End Function
