@@ -35,14 +35,16 @@ Partial Public Class FRM_ConcreteSectionsNew
                 Me.Invalidate()
         End Select
     End Sub
-    Private deletingUserRowIndex As Integer = -1
-    Private Sub DGV_User_RowDeleting(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DGV_User.UserDeletingRow
-        deletingUserRowIndex = e.Row.Index
+    ' The index of the row being deleted, kept before the grid drops it, for the user rebar and
+    ' prestress strand grids.
+    Private deletingRowIndex As Integer = -1
+    Private Sub DGV_RowDeleting(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DGV_User.UserDeletingRow, DGV_PrestressedBars.UserDeletingRow
+        deletingRowIndex = e.Row.Index
     End Sub
     Private Sub DGV_User_RowDeleted(sender As Object, e As DataGridViewRowEventArgs) Handles DGV_User.UserDeletedRow
         On Error Resume Next
         Dim T As Integer = LST_ConcreteSections.SelectedIndex
-        MyC1(T).DeleteUserReinforcementLayer(deletingUserRowIndex)
+        MyC1(T).DeleteUserReinforcementLayer(deletingRowIndex)
         UpdateUserGrid(MyC1(T), DGV_User)
         PIC_Draw1.Invalidate()
     End Sub

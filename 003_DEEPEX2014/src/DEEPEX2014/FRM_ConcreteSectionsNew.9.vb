@@ -26,16 +26,12 @@ Partial Public Class FRM_ConcreteSectionsNew
         End Select
     End Sub
 
-    Private deletingPrestressRowIndex As Integer = -1
-    Private Sub DGV_PrestressBars_RowDeleting(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DGV_PrestressedBars.UserDeletingRow
-        deletingPrestressRowIndex = e.Row.Index
-    End Sub
     Private Sub DGV_PrestressBars_RowDeleted(sender As Object, e As DataGridViewRowEventArgs) Handles DGV_PrestressedBars.UserDeletedRow
         On Error Resume Next
         Dim SelectedIndexC As Integer = LST_ConcreteSections.SelectedIndex
         ' This relies on grid rows matching PrestressStrands one to one and in the same order. The
         ' deleted row's index, taken before the grid dropped it, picks the strand to remove.
-        MyC1(SelectedIndexC).PRS.PrestressStrands.RemoveAt(deletingPrestressRowIndex)
+        MyC1(SelectedIndexC).PRS.PrestressStrands.RemoveAt(deletingRowIndex)
         ' The grid is rebuilt from the model so rows stay aligned with the strand list.
         UpdatePrestressUserGrid(MyC1(SelectedIndexC), DGV_PrestressedBars)
         PIC_Draw1.Invalidate()
