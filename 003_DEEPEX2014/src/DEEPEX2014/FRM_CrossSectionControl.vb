@@ -578,16 +578,23 @@ SkipClicks:
         If Asc(e.KeyChar) <> 8 Then
             If Asc(e.KeyChar) < 48 Or Asc(e.KeyChar) > 57 Then
                 e.Handled = True
-
-                Try
-                    HScrollBar1.Value = CInt(txtbox_lengthtop.Text)
-                Catch ex As Exception
-
-                End Try
+                SetBarFromText(HScrollBar1, txtbox_lengthtop.Text)
             End If
         End If
 
 
+    End Sub
+
+    ''' <summary>
+    ''' Puts a box's number into its bar. Empty text or a value outside the bar's range leaves the
+    ''' bar as it is.
+    ''' </summary>
+    Private Shared Sub SetBarFromText(bar As ScrollBar, text As String)
+        Try
+            bar.Value = CInt(text)
+        Catch ex As Exception
+
+        End Try
     End Sub
 
     Private Sub HScrollBar21_Click(sender As Object, e As EventArgs) Handles HScrollBar1.ValueChanged
@@ -621,11 +628,7 @@ SkipClicks:
         If Asc(e.KeyChar) <> 8 Then
             If Asc(e.KeyChar) < 48 Or Asc(e.KeyChar) > 57 Then
                 e.Handled = True
-                Try
-                    HScrollBar4.Value = CInt(TextBox1.Text)
-                Catch ex As Exception
-
-                End Try
+                SetBarFromText(HScrollBar4, TextBox1.Text)
             End If
         End If
         csec.generate_fenced_diagramm = True
@@ -646,12 +649,7 @@ SkipClicks:
         If Asc(e.KeyChar) <> 8 Then
             If Asc(e.KeyChar) < 48 Or Asc(e.KeyChar) > 57 Then
                 e.Handled = True
-
-                Try
-                    HScrollBar2.Value = CInt(txtbox_lengthbottom.Text)
-                Catch ex As Exception
-
-                End Try
+                SetBarFromText(HScrollBar2, txtbox_lengthbottom.Text)
             End If
         End If
 
@@ -675,11 +673,7 @@ SkipClicks:
         If Asc(e.KeyChar) <> 8 Then
             If Asc(e.KeyChar) < 48 Or Asc(e.KeyChar) > 57 Then
                 e.Handled = True
-                Try
-                    HScrollBar3.Value = CInt(Txtbox_Transparency.Text)
-                Catch ex As Exception
-
-                End Try
+                SetBarFromText(HScrollBar3, Txtbox_Transparency.Text)
             End If
         End If
 
