@@ -208,18 +208,16 @@ Public Class userSegment
             Dim E As Double = xo ^ 2 - Me.x ^ 2 + yo ^ 2 - Me.y ^ 2
             Dim F As Double = xo ^ 2 - Me.xint ^ 2 + yo ^ 2 - Me.yint ^ 2
 
-            Dim yc As Double
-
-            yc = (A * F - C * E) / (A * D - B * C)
-
-            Dim xc As Double = (E * D - B * F) / (A * D - B * C)
+            Dim det As Double = A * D - B * C
+            Dim xc As Double = (E * D - B * F) / det
+            Dim yc As Double = (A * F - C * E) / det
 
             ' This local Rarc hides the field, so drawing never changes the stored Rarc, Xcarc or
             ' Ycarc that inarc uses.
             Dim Rarc As Double = Math.Sqrt((xo - xc) ^ 2 + (yo - yc) ^ 2)
 
-            ' Collinear points make the determinant zero. Double then gives NaN or Infinity, and
-            ' the arc falls back to the chord midpoint.
+            ' Collinear points make det zero. Double then gives NaN or Infinity, and the arc falls
+            ' back to the chord midpoint.
             If Double.IsNaN(Rarc) Or Double.IsInfinity(Rarc) Then
                 xl.Add((xo + Me.x) / 2)
                 yl.Add((yo + Me.y) / 2)
