@@ -448,8 +448,8 @@ Public Class FRM_WaleSegments
         Dim iG As Integer
         Try
 
-            iRR = e.Row.Index
-            If iRR < 0 Then iRR = iDeletingRow
+            ' The row has left the grid by now; its index was taken while it was being deleted.
+            iRR = iDeletingRow
             If iRR >= 0 Then
 
                 jN = WLS.Count - 1
