@@ -161,9 +161,6 @@ Partial Public Class FRM_Wall
                 W1.Diaphragm(i).Ixx = TXT_Ixx.Text
                 W1.Diaphragm(i).Tf = TXT_tf.Text
                 W1.Diaphragm(i).Tw = TXT_Bw.Text
-                If W1.WallTypeClassIndex = 40 OrElse W1.WallTypeClassIndex = 20 Then
-                    W1.Diaphragm(i).Tw = W1.Diaphragm(i).Bf
-                End If
                 W1.Diaphragm(i).TreatAsSlab = CHK_TreatAsSlab.Checked
             Catch ex As Exception
 
@@ -184,6 +181,8 @@ Partial Public Class FRM_Wall
                     Case 30
                         W1.Diaphragm(i).Type = 2 'HC
                 End Select
+                ' A reinforced concrete segment's web is as wide as its flange.
+                If W1.Diaphragm(i).Type = 0 Then W1.Diaphragm(i).Tw = W1.Diaphragm(i).Bf
                 W1.Diaphragm(i).MyColor = Color.LightGray
             Catch ex As Exception
 
