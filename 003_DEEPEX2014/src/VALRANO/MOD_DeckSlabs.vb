@@ -55,6 +55,8 @@ Class liningLatticeBeam
         t.d1 = d1
         t.d2 = d2
         t.d3 = d3
+        t.e = e
+        t.userdefined = userdefined
 
         Return t
     End Function
@@ -114,7 +116,7 @@ Class liningLatticeBeam
         End If
         '' load 
         Try
-            Dim reader As New System.IO.StreamReader(ReadFile)  '' open a streamreader
+            Using reader As New System.IO.StreamReader(ReadFile)  '' open a streamreader
             Dim Str() As String
             ' The first two lines hold the table name and unit of measure and are skipped.
             Str = reader.ReadLine.Split(New String() {" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)  '' Name
@@ -149,7 +151,7 @@ Class liningLatticeBeam
                     Exit While
                 End If
             End While
-            reader.Dispose()
+            End Using
 
         Catch ex As Exception
             ' Error opening file
@@ -185,9 +187,9 @@ Class liningLatticeBeam
     ''' </summary>
     Public Sub ReadToXML(ByRef x1 As System.Xml.XmlNode)
 
-        ' Values are read from child nodes by local name. Unknown names are ignored, and missing
+        ' Values are read from attributes and child nodes by local name. Unknown names are ignored, and missing
         ' ones leave the field unchanged.
-        For Each x As Xml.XmlNode In x1.ChildNodes
+        For Each x As Xml.XmlNode In x1.Attributes.Cast(Of Xml.XmlNode)().Concat(x1.ChildNodes.Cast(Of Xml.XmlNode)())
 
             Select Case x.LocalName
 
@@ -294,6 +296,7 @@ Class steelplateLining
         t.steelId = steelId
         t.tp = tp
         t.Styp = Styp
+        t.CalculatePropertieS()
         Return t
     End Function
     Friend Overrides Sub ModifyUnits(ByRef U As UnitConversion, ByRef DoRound As Boolean, ByRef infoNew As ProjectInformation)
@@ -403,7 +406,9 @@ Class steelplateLining
         st.Fy = Project3D.Steel(steelId).Ft(0)
         st.Ixx = DEEPEX2014.RectIxx(st.bf, st.D)
         st.Iyy = DEEPEX2014.RectIxx(st.D, st.bf)
-        st.J = Math.Sqrt(st.Ixx ^ 2 + st.Iyy ^ 2)
+        Dim aLong As Double = Math.Max(st.bf, st.D)
+        Dim bShort As Double = Math.Min(st.bf, st.D)
+        st.J = aLong * bShort ^ 3 * (1 / 3 - 0.21 * (bShort / aLong) * (1 - bShort ^ 4 / (12 * aLong ^ 4)))
         ' Radius of gyration is sqrt(I / A) about each axis.
         st.rX = Math.Sqrt(st.Ixx / st.A)
         st.rY = Math.Sqrt(st.Iyy / st.A)
@@ -441,6 +446,9 @@ Class steelplateLining
 
 
         sectionGraphics.RenderInPicture(graphics)
+        p.Dispose()
+        s.Dispose()
+        p4.Dispose()
     End Sub
     Public Function getScale(ByRef illustrationobject As PictureBox)
         ' Fits the plate thickness into 40% of the picture width and the strip width Styp into 80%
