@@ -25,10 +25,10 @@ Partial Module MOD_DeepCalculator
                     Else
                         Dim PB As MOD_RC_Slab.Node3D = SP.GetEndPoint
                         If PointIsWithinMSElines(PB.X, PB.Z, r, rb, ST, DR_SIDE) = False Then
-                            Dim PI As MOD_RC_Slab.Node3D = MOD_RT_WALL.RT_Line_IntersectsLineSegment(r, SP.X, SP.Z, PB.X, PB.Y)
+                            Dim PI As MOD_RC_Slab.Node3D = MOD_RT_WALL.RT_Line_IntersectsLineSegment(r, SP.X, SP.Z, PB.X, PB.Z)
                             If IsNothing(PI) = False Then
                             Else
-                                PI = MOD_RT_WALL.RT_Line_IntersectsLineSegment(rb, SP.X, SP.Z, PB.X, PB.Y)
+                                PI = MOD_RT_WALL.RT_Line_IntersectsLineSegment(rb, SP.X, SP.Z, PB.X, PB.Z)
                             End If
                             If IsNothing(PI) = False Then
                                 ' XmaxLap is the length of support lying between the crossing with
@@ -242,7 +242,7 @@ Partial Module MOD_DeepCalculator
                 RLINE.xp(i) = L2(i).X
                 RLINE.yp(i) = L2(i).Z
                 Dim tempBoring As Boring = DS.BoringAtX(RLINE.xp(i), MyN, MySoils, P3.Borings, P3, False)
-                Dim MySoil1 As Soil = ModMain.SoilAt_XYZ(MyN, X2, RLINE.yp(i), DS, tempBoring, MySoils, tempUserCode, False, DS.UseCustomLineMode, False, False, P3.Slabs, P3, 0.0)
+                Dim MySoil1 As Soil = ModMain.SoilAt_XYZ(MyN, RLINE.xp(i), RLINE.yp(i), DS, tempBoring, MySoils, tempUserCode, False, DS.UseCustomLineMode, False, False, P3.Slabs, P3, 0.0)
                 ' Friction angles are stored in radians and cohesion is converted by ConvC. The i
                 ' and j values are always equal.
                 RLINE.fri(i) = MySoil1.FR * PI / 180
@@ -471,7 +471,7 @@ Partial Module MOD_DeepCalculator
                     r.EQx(i_T, MyN) = Find_VALinBetweenX(yT, r.yp(i_T + 1), r.EQx(i_T + 1, MyN), r.yp(i_T), r.EQx(i_T, MyN))
                     r.yp(i_T) = yT
 
-                ElseIf yT > r.yp(i_T) Then
+                ElseIf yT > r.yp(i_T) AndAlso i_T > 0 Then
 
                     ' When yT lies above node i_T, the node above it is moved onto yT and the
                     ' integration starts there.
@@ -481,7 +481,7 @@ Partial Module MOD_DeepCalculator
                 End If
 
                 'adjust ib
-                If yb < r.yp(ib) Then
+                If yb < r.yp(ib) AndAlso ib < im Then
                     ' The bottom is clipped after the top, working on nodes that may already have
                     ' been moved.
                     r.EQx(ib + 1, MyN) = Find_VALinBetweenX(yb, r.yp(ib + 1), r.EQx(ib + 1, MyN), r.yp(ib), r.EQx(ib, MyN))
