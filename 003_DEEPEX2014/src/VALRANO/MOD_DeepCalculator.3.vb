@@ -254,7 +254,7 @@ Partial Module MOD_DeepCalculator
 
             If Mangle <> 1 And OptRecordXML = True Then
                 MyXML.Add_SimpleText("Ground surface is sloped, increase apparent pressure:")
-                MyXML.Add_TwoParameterMultiply("p", "f1", "(1 + sin(" & Math.Round(AlphaSur * 180 / PI, 2) & "deg))", "", "p", "c1", Math.Round(pC, 3), MyI.UnitS)
+                MyXML.Add_TwoParameterMultiply("p", "f1", "(1 + sin(" & Math.Round(AlphaSur * 180 / PI, 2) & "deg))", "", "p", "f1", Math.Round(PF, 3), MyI.UnitS)
             End If
 
             ' Only a bench cut scales PF by m. With a slope angle, the slope already enters
