@@ -356,7 +356,7 @@ Partial Module MOD_DeepCalculator
         Else
             ' First pass sums element moments from the support down to the excavation, with no
             ' sign test.
-            For i = iSP To Math.Max(iExc - 1, iSP)    ' Must be below the Support
+            For i = iSP To iExc - 1    ' Must be below the Support
                 ' Add Moment about the bottom
                 dTurn = MyW.RES.EL(iSP) - MyW.RES.EL(i)
                 dDepth = MyW.RES.EL(i) - MyW.RES.EL(i + 1)
