@@ -75,10 +75,10 @@ Partial Module MOD_DeepCalculator
                         End If
                     Else
                         iBase = System.Math.Min(i - 1, n)
-                        Zbase = MyW.RES.EL(iBase)
                         If iBase < n Then
                             If wi(iBase + 1) = 0 Then iBase = iBase + 1
                         End If
+                        Zbase = MyW.RES.EL(iBase)
                         If OptRecordXML = True Then MyXML.Add_SimpleEqual("EL", "base", Math.Round(Zbase, 3), MyI.UnitL & " (virtual fixity point)")
                         GoTo ret
                     End If
