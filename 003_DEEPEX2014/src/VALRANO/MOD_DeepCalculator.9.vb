@@ -266,7 +266,7 @@ Partial Module MOD_DeepCalculator
                         ' Tension is clipped to 0. With K = 0.33, effective stress 20 and c = 10,
                         ' the result 6.6 - 11.5 is below zero, so S1 = 0.
                         S1 = Math.Max(Kaik(i) * ver_avg(i) + UseAnyKaRt * 2 * FAik(i) * Math.Sqrt(Kaik(i)), 0.0)
-                        S2 = Math.Max(Kaik(ip) * ver_avg(ip) + UseAnyKaRt * 2 * FAik(i) * Math.Sqrt(Kaik(i)), 0.0)
+                        S2 = Math.Max(Kaik(ip) * ver_avg(ip) + UseAnyKaRt * 2 * FAik(ip) * Math.Sqrt(Kaik(ip)), 0.0)
 
                         ' FDRx_soil is only added to and never reset here, so the caller must zero
                         ' it before the first slice. It holds the soil force alone, without Skam,
@@ -316,7 +316,7 @@ Partial Module MOD_DeepCalculator
                     If AreaM2 <> 0.0R Then
                         Ycenter = SumMomentY / AreaM2
                     Else
-                        Ycenter = yt + (yt - ys) / 2.0R
+                        Ycenter = ys + (yt - ys) / 2.0R
                     End If
 
                     FZfriction = FZtotal
@@ -469,7 +469,7 @@ RET:
 
             End If
 
-            Return LineLoadOnWall
+            Return 0
 
         End Function
 
