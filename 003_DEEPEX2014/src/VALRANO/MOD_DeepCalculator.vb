@@ -173,7 +173,7 @@ SkipThrustAnalysis:
 
             TopSlopeEL = MyST.SurfaceR(0).Y
             i_EndSlope = MyST.SurfaceR.GetUpperBound(0)
-            xt = myW.RES.x + myW.RES.x
+            xt = Winst.X + Winst.W
             EL = myW.RES.EL(myW.Nd)
 
             ' A surface at or below the wall tip means no wedge. The jump lands before the
@@ -200,7 +200,7 @@ SkipThrustAnalysis:
                     Else
 
                         'possibly the line starts and ends at the same point...
-                        If p1x <= xt + myW.RES.L + p2x <= xt + myW.RES.L Then UseWedge = True
+                        If p1x <= xt + myW.RES.L And p2x <= xt + myW.RES.L Then UseWedge = True
 
                     End If
                 End If
@@ -379,7 +379,7 @@ withWedge:
                     Else
 
                         'possibly the line starts and ends at the same point...
-                        If p1x <= xt + MyW.RES.L + p2x <= xt + MyW.RES.L Then UseWedge = True
+                        If p1x <= xt + MyW.RES.L And p2x <= xt + MyW.RES.L Then UseWedge = True
 
                     End If
                 End If
