@@ -203,7 +203,7 @@ Partial Module MOD_DeepCalculator
                 qBLD = 0.0#
             End Try
 
-            qPERMcalculated = qPERMcalculated + qBLD
+            qPERMcalculated = qPERMcalculated Or (qBLD <> 0.0#)
 
             'Footings
             'Footings: Perm
@@ -218,7 +218,7 @@ Partial Module MOD_DeepCalculator
                 qFND = 0.0#
             End Try
 
-            qPERMcalculated = qPERMcalculated + qFND
+            qPERMcalculated = qPERMcalculated Or (qFND <> 0.0#)
 
             'SurcPointLoad Perm
             'SurcPointLoad Temp
@@ -419,7 +419,7 @@ Partial Module MOD_DeepCalculator
                     APsa.H.LateralAssume.SetDefaultDX(P3.GeneralInfo)
                     APsa.H.PerformSettlementAnalysis = True
 
-                    Dim MyMine As MOD_BoringClass.Boring = P3.GetBoringAtFEM3D(SE.MyPile.MyPile.X, SE.MyPile.MyPile.X, 0)
+                    Dim MyMine As MOD_BoringClass.Boring = P3.GetBoringAtFEM3D(SE.MyPile.MyPile.X, SE.MyPile.MyPile.Y, 0)
                     C.Analyze(P3, MySoils, P3.DesignSections(0), SE.MyPile.MyPile.MyPile, APsa.H, SE.MyRes, MyMine, Nothing, Nothing, True, False, Nothing)
 
                 End If
@@ -434,8 +434,8 @@ Partial Module MOD_DeepCalculator
             Dim tempSoils As List(Of MODsoils.Soil) = Nothing
             Dim C As MOD_PileSettlementAnalysis.PileAnalysisCalculator
 
-            ' Any exception ends this batch's loop with no error raised. Elements after the
-            ' failing one in this list keep whatever results they had before.
+            ' Any exception ends this batch's loop and is raised again to the waiting caller.
+            ' Elements after the failing one in this list keep whatever results they had before.
             Try
 
                 MODsoils.Soil.CopyArray(Project3D.Soils, tempSoils, False, False)
@@ -462,7 +462,7 @@ Partial Module MOD_DeepCalculator
                         APsa.H.LateralAssume.SetDefaultDX(Project3D.GeneralInfo)
                         APsa.H.PerformSettlementAnalysis = True
 
-                        Dim MyMine As MOD_BoringClass.Boring = Project3D.GetBoringAtFEM3D(SE.MyPile.MyPile.X, SE.MyPile.MyPile.X, 0)
+                        Dim MyMine As MOD_BoringClass.Boring = Project3D.GetBoringAtFEM3D(SE.MyPile.MyPile.X, SE.MyPile.MyPile.Y, 0)
                         C.Analyze(Project3D, tempSoils, Project3D.DesignSections(0), SE.MyPile.MyPile.MyPile, APsa.H, SE.MyRes, MyMine, Nothing, Nothing, True, False, Nothing)
 
                     End If
@@ -470,7 +470,7 @@ Partial Module MOD_DeepCalculator
                 Next SE
 
             Catch ex As Exception
-
+                Throw
             End Try
 
         End Sub
