@@ -407,7 +407,7 @@ Partial Module MOD_DesignSectionClass
         End Function
         Public Function GroundElev(ByRef MyN As Integer) As Double
             ' Returns the higher of the left and right ground elevations for the stage.
-            GroundElev = Math.Max(Staging(0).S(MyN).SurfaceL(Staging(0).S(MyN).SurfaceL.GetUpperBound(0)).Y, Staging(0).S(MyN).SurfaceR(MyN).Y)
+            GroundElev = Math.Max(Staging(0).S(MyN).SurfaceL(Staging(0).S(MyN).SurfaceL.GetUpperBound(0)).Y, Staging(0).S(MyN).SurfaceR(0).Y)
         End Function
 
         Public Function GroundElev(ByRef MyN1 As Integer, ByRef MySide As Integer) As Double
@@ -418,7 +418,7 @@ Partial Module MOD_DesignSectionClass
             If MySide <= 0 Then
                 GroundElev = Staging(0).S(MyN).SurfaceL(Staging(0).S(MyN).SurfaceL.GetUpperBound(0)).Y
             Else
-                GroundElev = Staging(0).S(MyN).SurfaceR(MyN).Y
+                GroundElev = Staging(0).S(MyN).SurfaceR(0).Y
             End If
 
         End Function
@@ -551,7 +551,7 @@ Partial Module MOD_DesignSectionClass
         Public Function ReturnCriticalDS_FStipWedge() As Double
             ReturnCriticalDS_FStipWedge = -1
 
-            Dim myValue As Double = ReturnCriticalDS_FScircular(Staging(0).S)
+            Dim myValue As Double = ReturnCriticalDS_FStipWedge(Staging(0).S)
             ' The first wall's value is used only when it is above 0, whereas later walls are
             ' accepted at 0 or above.
             If myValue > 0 Then
