@@ -77,10 +77,9 @@ Partial Module MOD_DesignSectionClass
                     If UseC = True Then
                         ' With a custom surface, every wall reads wall 0's stage surface. The left
                         ' level is taken at each wall's own X. The right level is taken at the X
-                        ' of the first point of wall 0's right surface, so it is the same value in
-                        ' every wall's right row.
+                        ' of the first point of each wall's own right surface for that stage.
                         t1 = Staging(0).S(i).Water.CustomSurface.Y_Surface(Staging(ik).MyWall.X)
-                        t2 = Staging(0).S(i).Water.CustomSurface.Y_Surface(Staging(0).S(i).SurfaceR(0).X)
+                        t2 = Staging(0).S(i).Water.CustomSurface.Y_Surface(Staging(ik).S(i).SurfaceR(0).X)
                     Else
                         ' Without a custom surface, each wall's own stage supplies Z (left row)
                         ' and Zexc (right row).
@@ -265,7 +264,6 @@ Partial Module MOD_DesignSectionClass
                                 If UseConventional = True And UseSprings = False Then
                                     Generate_EQassumptionsDetailList.Add("Seismic effects considered with automatic Wood approach for rigid walls.")
                                 End If
-                                Generate_EQassumptionsDetailList.Add("progressively reduce")
                                 If UseSprings = True Then
                                     Generate_EQassumptionsDetailList.Add("Seismic effects considered with automatic Wood approach. Initial earthquake pressures start")
                                     Generate_EQassumptionsDetailList.Add("from Wood pressures (i.e. rigid walls), and progressively reduce towards Mononobe-Okabe")
