@@ -58,8 +58,8 @@ Partial Module MOD_DesignSectionClass
             For i As Integer = 0 To NumWalls
                 ' The lists are filled once per wall index 0 to NumWalls, so typeDescriptions(W)
                 ' and wallClassIndices(W) below line up with wall number W.
-                wallTypes.Add(P3.WallSections(Me.Staging(0).MyWall.MyWallIndex).WallType)
-                wallClassIndices.Add(P3.WallSections(Me.Staging(0).MyWall.MyWallIndex).WallTypeClassIndex)
+                wallTypes.Add(P3.WallSections(Me.Staging(i).MyWall.MyWallIndex).WallType)
+                wallClassIndices.Add(P3.WallSections(Me.Staging(i).MyWall.MyWallIndex).WallTypeClassIndex)
                 typeDescriptions.Add(WallTypeClasses(wallClassIndices(i)).Describe)
             Next
 
