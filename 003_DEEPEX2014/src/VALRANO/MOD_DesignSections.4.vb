@@ -31,6 +31,7 @@ Partial Module MOD_DesignSections
                 If MyST.ActiveCFS.IsCalculated = True Then
                     '2nd step compute 3D ratios
                     tempACT3D.DetermineArchingRatios(MyN, MyW, DR_Side, MyST, DS, MyB, MySoils, TXT_Up, MyFRM, True, True, MyST.EQ_Use, MyST.ActiveCFS.IsCalculated, RATACT_3D2D, MyScratch, OptRecordScratch, P3, Windex)
+                    RATACT_3D2D.IsCalculated = True
                 Else
                     Dim doit As Boolean = False
                     If MyST.Drive_PressureMethod = PressureMethod.RankineActive Then doit = True
@@ -44,7 +45,7 @@ Partial Module MOD_DesignSections
                         MyST.ActiveCFS.AnalyzeWallThrustsActive(MyN, MyW, DR_Side, MyST, DS, P3.Borings(DS.BoringIndex), MySoils, TXT_Up, MyFRM, True, OptShowFRMB, MyST.EQ_Use, True, MyScratch, OptRecordScratch, P3, Windex)
                     Else
                         tempACT3D.DetermineArchingRatios(MyN, MyW, DR_Side, MyST, DS, MyB, MySoils, TXT_Up, MyFRM, True, True, MyST.EQ_Use, MyST.ActiveCFS.IsCalculated, RATACT_3D2D, MyScratch, OptRecordScratch, P3, Windex)
-                        ' The flag is set here and in the simple wedge branch. The
+                        ' The flag is set here, in the calculated branch above and in the simple wedge branch. The
                         ' AnalyzeWallThrustsActive branch is not given RATACT_3D2D, so its flag
                         ' stays False.
                         RATACT_3D2D.IsCalculated = True
@@ -176,8 +177,11 @@ Partial Module MOD_DesignSections
             FileOpen(199, ParentDirectory & fNameUserTemp, OpenMode.Input)
             ' Only the first line is read, and it is returned as written without checking that the
             ' folder exists.
-            newPath = LineInput(199)
-            FileClose(199)
+            Try
+                newPath = LineInput(199)
+            Finally
+                FileClose(199)
+            End Try
             Return newPath
         Else
             newPath = System.Environment.GetFolderPath(System.Environment.SpecialFolder.Personal)
