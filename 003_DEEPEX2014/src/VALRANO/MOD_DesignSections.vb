@@ -474,7 +474,7 @@ Partial Module MOD_DesignSections
                         ' not change.
                         For J3 = 0 To j
                             For j = 0 To j2
-                                If j < j2 Then SC = SC & CStr(DS(i).BuildingUsed(J3, j)) & cDelim Else SC = SC & CStr(DS(i).BuildingUsed(J3, j)) & vbCrLf
+                                If j < j2 Then S = S & CStr(DS(i).BuildingUsed(J3, j)) & cDelim Else S = S & CStr(DS(i).BuildingUsed(J3, j)) & vbCrLf
                             Next
                         Next
                     End If
@@ -489,7 +489,7 @@ Partial Module MOD_DesignSections
                     If j >= 0 And j2 >= 0 Then
                         For J3 = 0 To j
                             For j = 0 To j2
-                                If j < j2 Then SC = SC & CStr(DS(i).FootingUsed(J3, j)) & cDelim Else SC = SC & CStr(DS(i).FootingUsed(J3, j)) & vbCrLf
+                                If j < j2 Then S = S & CStr(DS(i).FootingUsed(J3, j)) & cDelim Else S = S & CStr(DS(i).FootingUsed(J3, j)) & vbCrLf
                             Next
                         Next
                     End If
@@ -545,7 +545,7 @@ Partial Module MOD_DesignSections
                 ' handling happens inside the called routines.
                 Call SoilNailsToString(DS(i), cDelim, S, InputVersion)
                 If (InputVersion >= 8.16) Then SC = WallElementsToString(DS(i).WallElements, cDelim, InputVersion) : S = S & SC
-                If (MyVersion >= 8.167) Then S = S & CStr(DS(i).ControlESP) & vbCrLf
+                If (InputVersion >= 8.167) Then S = S & CStr(DS(i).ControlESP) & vbCrLf
                 If (InputVersion >= 8.171) Then SC = DS(i).CustomSurfaceLinesToString(cDelim, InputVersion) : S = S & SC
                 SC = MOD_SlopeStabl.CustomSlopeSurfacesToString(DS(i), cDelim, InputVersion) : S = S & SC
                 If (InputVersion >= 8.177) Then SC = DS(i).CustomPorePressureLinesToString(cDelim, InputVersion) : S = S & SC
