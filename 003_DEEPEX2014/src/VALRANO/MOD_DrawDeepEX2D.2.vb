@@ -82,6 +82,7 @@ Partial Module MOD_DrawDeepEX2D
                         If MySP(i).IsActive(MyN) = True Or Show_Envelopes = True Then
                             'Find Support Location and Angle
                             MyPen.Color = Color.Black
+                            SupportAngle = PI
                             Select Case MySP(i).Type
                                 Case 0, 8, 9, 10
                                     'Top beam connected to bottom beam
@@ -178,8 +179,8 @@ Partial Module MOD_DrawDeepEX2D
                                     SupportAngle = 0
                                     If MySP(i).Type = 5 Then SupportAngle = PI
                                     i = i
-                                ' SupportAngle is not assigned for type 6. The value left by the
-                                ' previous support in the loop is reused for its arrows.
+                                ' SupportAngle for type 6 keeps the default set before this
+                                ' Select.
                                 Case 6
                                     'Draw FEM results connecting to waling
                                 Case 7
@@ -447,17 +448,18 @@ Partial Module MOD_DrawDeepEX2D
                                 HeightSupport = MySP(i).Flat(MyN) / MySP(i).S
 
                                 SupportText = "" & Math.Round(Abs(HeightSupport), 2) & " " & DS.ProjectInfo.UnitWL
+                                Dim FlatAngle As Double
                                 If HeightSupport <= 0 Then
-                                    ' This overwrites SupportAngleChain, and the ShapeType 3
-                                    ' labels below still read it in the same iteration.
-                                    SupportAngleChain = -PI
+                                    ' A separate angle keeps SupportAngleChain intact for the
+                                    ' ShapeType 3 labels below in the same iteration.
+                                    FlatAngle = -PI
                                     DeltX = -5
                                 Else
-                                    SupportAngleChain = 0
+                                    FlatAngle = 0
                                     DeltX = 5
                                 End If
 
-                                DrawLeader(g, StartXX + DeltX, StartYY, HeightSupport * SCLDraw, PI + SupportAngleChain, 10, 0,
+                                DrawLeader(g, StartXX + DeltX, StartYY, HeightSupport * SCLDraw, PI + FlatAngle, 10, 0,
                                                                                                     SupportText,
                                                                                                     MyPen, MyFont)
 
@@ -523,7 +525,7 @@ Partial Module MOD_DrawDeepEX2D
 
                                             SupportText = Math.Round(HeightSupport, 2) & P3.GeneralInfo.UnitWL
                                             If DrawHeight = True Then
-                                                DrawLeader(g, EndXX, StartYY, HeightSupport * SCLDraw, SupportAngle + PI - SupportAngleChain, 10, 0, SupportText, MyPen, MyFont, True)
+                                                DrawLeader(g, EndXX, EndYY, HeightSupport * SCLDraw, SupportAngle + PI - SupportAngleChain, 10, 0, SupportText, MyPen, MyFont, True)
 
 
                                             Else
@@ -566,6 +568,10 @@ Partial Module MOD_DrawDeepEX2D
                 End If
 
             Catch ex As Exception
+            Finally
+                MyBrushText.Dispose()
+                MyBrush.Dispose()
+                MyPen.Dispose()
             End Try
 
         End Sub
