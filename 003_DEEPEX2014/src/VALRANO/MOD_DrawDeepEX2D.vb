@@ -36,6 +36,7 @@ Namespace DEEPEX2014
                 Else
                     If ST.BaseWallIsActive = False Then
                         ' An inactive base wall is outlined with a dashed dark gray pen.
+                        colPen.Dispose()
                         colPen = New Pen(Color.DarkGray, 1)
                         colPen.DashStyle = Drawing2D.DashStyle.Dash
                     End If
@@ -124,6 +125,7 @@ Namespace DEEPEX2014
                             End If
                         End If
                         g.DrawPath(colPen, Grp)
+                        Grp.Dispose()
                     End If
                     Dim ConcreteWallB, ConcreteFaceB, Draw_LongRebar, Draw_Corrugated, Draw_hill As Boolean
                     ConcreteWallB = False
@@ -226,12 +228,13 @@ Namespace DEEPEX2014
                         LOOPStep = -1
                     End If
                     Dim I1 As Integer
+                    Dim WWWall As Integer = WW
                     For I1 = LOOPmin To LOOPmax Step LOOPStep
                         Dim H1 As Integer
                         If I1 = 1 And UsePileOffset = True Then
                             X1a = X1
                             X = Wsec.PileOffset
-                            H1 = WW
+                            H1 = WWWall
                             If UseFillerPile = True Then
                                 H1 = WWSecEmpty
                                 X = Wsec.W
@@ -420,14 +423,14 @@ Namespace DEEPEX2014
                                                     End If
                                                 End If
                                             Else
-                                                ' This Exit For leaves the slab loop itself, so the
-                                                ' sections below are not drawn either.
+                                                ' This Continue For skips only the rest of this
+                                                ' section, so the sections below are still drawn.
                                                 If Wsec.Diaphragm(i).Sv <= 0 Then
-                                                    Exit For
+                                                    Continue For
                                                 End If
                                                 Dim lwstirrup As Double = Wsec.Diaphragm(i).Rv.D * ScaleY / TT
                                                 If lwstirrup < 0.5 Then
-                                                    Exit For
+                                                    Continue For
                                                 End If
                                                 Dim Xw1, Xw2 As Double
                                                 Xw1 = MyWW.X + X + (Wsec.Diaphragm(i).RStop(0).C - Wsec.Diaphragm(i).RStop(0).R.D) / TT
@@ -580,6 +583,9 @@ Namespace DEEPEX2014
                         End If
                     Next I1
                 End If
+                colPen.Dispose()
+                MyBrush.Dispose()
+                SecBrush.Dispose()
             End Sub
         End Class
     End Module
