@@ -30,6 +30,7 @@ Partial Module MOD_DrawDeepEX2D
 
             Dim SolB As New SolidBrush(Color.Black)
             Dim PEN3 As New Pen(Color.Red) With {.Width = 3.0F}
+            Try
 
             Dim p0, p1, p2, pt3, p4, p5, p6, p7 As Integer
             Dim X1, X2, Y1, Y2, XI, XI1, YL1, YL2, Wsec As Double
@@ -134,7 +135,7 @@ Partial Module MOD_DrawDeepEX2D
                                         ' A following vertex with the same X means the outline has
                                         ' a vertical edge at this point.
                                         If MyPT(b).X = R.x(a + 1) Then
-                                            If MyPT(b).Y = R.x(a + 1) Then
+                                            If MyPT(b).Y = R.y(a + 1) Then
                                             Else
                                                 ' Moving this point 0.0001 to the left and inserting
                                                 ' a point at R.x(a) with the next Y turns a vertical
@@ -698,7 +699,9 @@ Partial Module MOD_DrawDeepEX2D
                                         GP.AddLine(pt3, p5, p0, p5)
 
                                         SolB.Color = P3.Soils(0).Color
-
+                                        If ShowTransparentB = True Then
+                                            SolB.Color = Color.FromArgb(TranLevel, SolB.Color.R, SolB.Color.G, SolB.Color.B)
+                                        End If
                                         g.FillPath(SolB, GP)
                                         GP.Reset()
 
@@ -817,6 +820,11 @@ Partial Module MOD_DrawDeepEX2D
 
 
             End If  'endif Nlayers >1
+            Finally
+                GP.Dispose()
+                SolB.Dispose()
+                PEN3.Dispose()
+            End Try
 
 
 
