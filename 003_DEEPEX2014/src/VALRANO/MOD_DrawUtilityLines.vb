@@ -35,6 +35,7 @@ Module MOD_DrawUtilityLines
                     Dim ccc As Color = GetTransparentColor(150, IT.MyColor)
                     Dim MyB1 As New SolidBrush(ccc)
                     DrawUtilityLinePlan(g, IT, MyG, xo, yo, MyB1, MyN)
+                    MyB1.Dispose()
                 Next
             End If
         End Sub
@@ -52,6 +53,7 @@ Module MOD_DrawUtilityLines
                         Dim ccc As Color = GetTransparentColor(150, IT.MyColor)
                         Dim MyB1 As New SolidBrush(ccc)
                         DrawUtilityLinePlanWithVisiblePTS(g, IT, MyG, xo, yo, MyB1, MyN, I.Items)
+                        MyB1.Dispose()
                     Next
                 End If
 
@@ -66,6 +68,7 @@ Module MOD_DrawUtilityLines
                         Dim ccc As Color = GetTransparentColor(150, IT.MyColor)
                         Dim MyB1 As New SolidBrush(ccc)
                         DrawUtilityLinePlanWithVisiblePTS(g, IT, MyG, xo, yo, MyB1, MyN, I.Items)
+                        MyB1.Dispose()
                     End If
                 Next
             End If
@@ -164,10 +167,14 @@ Module MOD_DrawUtilityLines
                             ' connect = False keeps each quad a separate figure instead of joining
                             ' it to the previous one.
                             U.MyDP.GRP.AddPath(myGP, False)
+                            myGP.Dispose()
                         End If
                     Next 'i
                 End If
             Next 'k
+            MyPEN.Dispose()
+            MyPENno.Dispose()
+            ColBrush.Dispose()
         End Sub
         Public Shared Sub DrawUtilityLinePlanWithVisiblePTS(ByRef g As Graphics, ByRef U As ItemLineSegment, ByRef MyG As GraphSetting, ByRef xo As Integer, ByRef yo As Integer, ByRef MyB As Brush, ByRef MyN As Integer, ByRef LPT As List(Of Integer))
 
@@ -249,6 +256,9 @@ Module MOD_DrawUtilityLines
                     Next 'i
                 End If
             Next 'k
+            MyPEN.Dispose()
+            MyPENno.Dispose()
+            ColBrush.Dispose()
             ' Anchors are drawn after the outlines so they sit on top.
             DrawUtilitySegmentBolts(g, U, MyG, xo, yo, MyN)
         End Sub
@@ -281,15 +291,16 @@ Module MOD_DrawUtilityLines
                     Next
                 End If
             Next
+            ColBrush.Dispose()
             DrawUtilitySegmentBolts(g, U, MyG, xo, yo, MyN)
         End Sub
         Public Shared Sub DrawUtilityNetworkLineSectionView(ByRef g As Graphics, ByRef L As List(Of ItemLineSegment), ByRef XposStart As Double, ByRef NodeStart As sNodeCl, ByRef MyG As GraphSetting, ByRef xo As Integer, ByRef yo As Integer, ByRef MyB As Brush, ByRef MyN As Integer)
-            Dim MyPEN As New Pen(Color.Black)
-            Dim MyPENno As New Pen(Color.Black)
-            MyPENno.DashStyle = Drawing2D.DashStyle.Dash
             ' Nothing or an empty list returns before L(0) is read.
             If L Is Nothing Then Exit Sub
             If L.Count = 0 Then Exit Sub
+            Dim MyPEN As New Pen(Color.Black)
+            Dim MyPENno As New Pen(Color.Black)
+            MyPENno.DashStyle = Drawing2D.DashStyle.Dash
             Dim X As Double = XposStart
 
             Dim d As Double
@@ -374,6 +385,8 @@ Module MOD_DrawUtilityLines
                 X = XX(XX.Count - 1)
 
             Next
+            MyPEN.Dispose()
+            MyPENno.Dispose()
 
         End Sub
         Public Shared Sub DrawUtilityExtractionSectionWithStaging(ByRef g As Graphics, ByRef MyN As Integer, ByRef sec1 As SectionForExtraction, ByRef sec2 As SectionForExtraction, ByRef MyG As GraphSetting, ByRef xo As Integer, ByRef yo As Integer, ByRef U As ItemLineSegment)
@@ -410,11 +423,16 @@ Module MOD_DrawUtilityLines
                 Case StageActive_State.NotAssigned
                 Case StageActive_State.Finished
                     If IsCUT Then
+                        MyB1.Dispose()
+                        MyPEN.Dispose()
+                        MyPENno.Dispose()
                         Exit Sub
                     Else
                         DRAWinsideTHESECTION = True
                     End If
                 Case StageActive_State.Staging
+                    MyPEN.Dispose()
+                    MyPENno.Dispose()
                     If IsCUT Then
                         ccc = GetTransparentColor(150, Color.Brown)
                         MyPEN = New Pen(ccc)
@@ -431,6 +449,8 @@ Module MOD_DrawUtilityLines
                     ' % gives 250. Color.FromArgb throws if alpha leaves 0..255, so PercentActive
                     ' must stay within 0..102.
                     ccc = GetTransparentColor(STGITM.PercentActive * 250 / 100, Color.Green)
+                    MyPEN.Dispose()
+                    MyPENno.Dispose()
                     MyPEN = New Pen(ccc)
                     MyPENno = New Pen(ccc)
             End Select
@@ -471,6 +491,10 @@ Module MOD_DrawUtilityLines
             ' Requires U.MyDP.GRP to exist already; the calc-items caller creates it before
             ' drawing. Outlines are added here even when they are not filled.
             U.MyDP.GRP.AddPath(myGP, False)
+            myGP.Dispose()
+            MyB1.Dispose()
+            MyPEN.Dispose()
+            MyPENno.Dispose()
         End Sub
         Public Shared Sub DrawUtilitySegmentBolts(ByRef g As Graphics, ByRef U As ItemLineSegment, ByRef MyG As GraphSetting, ByRef xo As Integer, ByRef yo As Integer, ByRef MyN As Integer)
 
