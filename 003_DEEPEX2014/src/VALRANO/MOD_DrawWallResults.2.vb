@@ -197,7 +197,7 @@ Partial Module MOD_DrawWallResults
                             End Try
 
                             ' Height is clamped to at least 3 pixels.
-                            g.FillRectangle(capbrush, X3, Y3, IP, Math.Max(Y3 - Y4, 3))
+                            g.FillRectangle(capbrush, X3, Y3, IP, Math.Max(Y4 - Y3, 3))
 
                         End If
                         Y3 = Y4
@@ -450,6 +450,13 @@ CONTINUEDraw_Moment:
             Catch ex As Exception
 
             End Try
+            MyPenM.Dispose()
+            MyPenMB.Dispose()
+            brushU.Dispose()
+            brushU2.Dispose()
+            brushMaxMin.Dispose()
+            MyPathM.Dispose()
+            MyPathMB.Dispose()
         End Sub
         Public Shared Sub Draw_MomentEnvelopeGlobal(ByRef g As Graphics, ByVal MyN As Integer, ByRef MyWW As WallResults, ByVal MyG As GraphSetting, ByRef SCLDraw As Double, ByVal Xo As Double, ByVal Yo As Double, ByVal doFILL As Boolean, ByRef MyGS As GraphSetting, ByRef MyFont As Font, ByRef MyI As ProjectInformation)
             Dim J7 As Integer
