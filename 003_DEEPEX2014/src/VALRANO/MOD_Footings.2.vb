@@ -453,7 +453,7 @@ Partial Module MOD_Footings
 
             For i = 0 To max1
                 'Add also footing level at MyN and detection
-                If L(i).IsActive(MyN) = True Then
+                If L(i).IsActive(Math.Min(MyN, L(i).IsActive.GetUpperBound(0))) = True Then
                     If L(i).DetectPlan(X, Y, MyN, Xpixel, Ypixel) = True Then
                         Return i
                     End If
