@@ -22,7 +22,7 @@ Partial Module MOD_Footings
                     For Each ld As MOD_TrapLoadGroup.BasicLoad In MYgrp.MyLoads
                         Dim i = Math.Min(MyN, ld.VAL.Count - 1)
                         If ld.IsActive(i) Then
-                            x = x + ld.FX(MyN)
+                            x = x + ld.FX(i)
                         End If
                     Next
                 Next
