@@ -430,8 +430,8 @@ Partial Module MOD_Footings
                 If X_INT <= l8 Then Exit Function  'no load
                 If X_INT > l8 And X_INT <= l7 Then
 
-                    xL = Min(l7, x2)
-                    xR = Max(X_INT, l8)
+                    xL = Min(X_INT, x2)
+                    xR = Max(l8, x1)
 
                     P_FootingWithinSlice = P * A0 * (xL - xR) / (Min(l7, x2) - Max(l8, x1))
 
@@ -636,6 +636,13 @@ Partial Module MOD_Footings
                 Exit Try
             End If
 
+            If F1.z(MyN) >= Max(zB1, zB2) Then
+                MP_FootingWithinSlice = Area * P
+                xL = Min(l7, x2)
+                xR = Max(l8, x1)
+                Exit Try
+            End If
+
             II = LinesIntersect(l7, F1.z(MyN), 0, x1, zB1, x2, zB2, l5, l6)
             If II = False Then Exit Function  ''This would be if the footing was not in the slice. Can't find intersection
 
@@ -654,11 +661,11 @@ Partial Module MOD_Footings
             If zB1 < zB2 Then  ' right high
                 If l5 <= l8 Then Exit Function  'no load
                 If l5 > l8 And l5 <= l7 Then
-                    xL = Min(l7, x2) : xR = Max(l5, l8)
+                    xL = Min(l5, x2) : xR = Max(l8, x1)
                     MP_FootingWithinSlice = P * (Area) * (xL - xR) / (Min(l7, x2) - Max(l8, x1))
                     ' Here the lever arm strip runs from the footing's left edge (clipped to x1)
-                    ' to the intersection (clipped to x2). The load fraction above uses a
-                    ' different strip.
+                    ' to the intersection (clipped to x2). The load fraction above uses the
+                    ' same strip.
                     xL = Min(l5, x2)
                     xR = Max(l8, x1)
                     Exit Try
