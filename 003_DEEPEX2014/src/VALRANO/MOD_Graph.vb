@@ -243,6 +243,7 @@ Public Module MOD_Graph
         Capt = MOD_Graph.Alveole(A + 180, R + 15)
         MyRect = New Rectangle(MyXR + Capt.X - 10, MyYR - Capt.Y - 10, 20, 20)
         G.DrawString("A-", MyFont, Brushes.Black, MyRect, MySF)
+        MyFont.Dispose() : CR.Dispose() : CF.Dispose() : TR.Dispose() : TF.Dispose() : TubeEP.Dispose() : MySF.Dispose()
     End Sub
 
     ''' <summary>
@@ -332,19 +333,19 @@ Public Module MOD_Graph
 
         ' RECTANGLE GENERAL
         Capt = MOD_Graph.Alveole(A + 90, R + 20)
-        MyRect = New Rectangle(Xleft + MyXR + Capt.X - 13, Ytop + MyYR - Capt.Y - 13, 26 * Scale, 26)
+        MyRect = New Rectangle(Xleft + MyXR + Capt.X - 13, Ytop + MyYR - Capt.Y - 13, 26, 26)
         G.DrawString("B+", MyFont, Brushes.Blue, MyRect, MySF)
 
         Capt = MOD_Graph.Alveole(A + 270, R + 20)
-        MyRect = New Rectangle(Xleft + MyXR + Capt.X - 13, Ytop + MyYR - Capt.Y - 13, 26 * Scale, 26)
+        MyRect = New Rectangle(Xleft + MyXR + Capt.X - 13, Ytop + MyYR - Capt.Y - 13, 26, 26)
         G.DrawString("B-", MyFont, Brushes.Blue, MyRect, MySF)
 
         Capt = MOD_Graph.Alveole(A, R + 20)
-        MyRect = New Rectangle(Xleft + MyXR + Capt.X - 13, Ytop + MyYR - Capt.Y - 13, 26 * Scale, 26)
+        MyRect = New Rectangle(Xleft + MyXR + Capt.X - 13, Ytop + MyYR - Capt.Y - 13, 26, 26)
         G.DrawString("A+", MyFont, Brushes.Black, MyRect, MySF)
 
         Capt = MOD_Graph.Alveole(A + 180, R + 20)
-        MyRect = New Rectangle(Xleft + MyXR + Capt.X - 13, Ytop + MyYR - Capt.Y - 13, 26 * Scale, 26)
+        MyRect = New Rectangle(Xleft + MyXR + Capt.X - 13, Ytop + MyYR - Capt.Y - 13, 26, 26)
         G.DrawString("A-", MyFont, Brushes.Black, MyRect, MySF)
 
         ' Groove numbers are drawn only for SISGEO probes (brand compared case-insensitively) when
@@ -391,6 +392,7 @@ Public Module MOD_Graph
             MyRect = New Rectangle(Xleft + MyXR + Capt.X - T8, Ytop + MyYR - Capt.Y - T8, T7, T7)
             G.DrawString(A_PLUS, MyFont, Brushes.Black, MyRect, MySF)
         End If
+        MyFont.Dispose() : CR.Dispose() : CF.Dispose() : TR.Dispose() : TF.Dispose() : TubeF.Dispose() : TubeEP.Dispose() : MySF.Dispose()
     End Sub
 
     ''' <summary>
@@ -515,6 +517,7 @@ Public Module MOD_Graph
         Capt = MOD_Graph.Alveole(A + 180, R)
         MyRect = New Rectangle(MyXR + Capt.X - 10, MyYR - Capt.Y - 10, 20, 20)
         G.DrawString(A_PLUS, MyFont, Brushes.Black, MyRect, MySF)
+        MyFont.Dispose() : CR.Dispose() : CF.Dispose() : TR.Dispose() : TF.Dispose() : TubeEP.Dispose() : MySF.Dispose()
     End Sub
 
     ''' <summary>
