@@ -94,7 +94,7 @@ Module MOD_GravityWallOptimizer
                     res.IsValid = True
                 End If
                 If res.HasExtremeCheck Then
-                    Dim ExtremeOK As Boolean = res.IsValid = (res.BlockResEQ(iBlock).FSrot >= params.FSrot_min) AndAlso res.BlockResEQ(iBlock).FSslide >= params.FSpass_min
+                    Dim ExtremeOK As Boolean = res.BlockResEQ(iBlock).FSrot >= params.FSrot_minExtreme AndAlso res.BlockResEQ(iBlock).FSslide >= params.FSpass_minExtreme
                     If Not ExtremeOK Then res.IsValid = False
                 End If
             End If
@@ -436,8 +436,8 @@ Module MOD_GravityWallOptimizer
 
             Dim lower As Double = params.MinWidths(blockIndex)
             Dim upper As Double = params.MaxWidths(blockIndex)
-            If blockIndex > 0 Then lower = Math.Max(lower, currentWidths(blockIndex - 1))
-            If blockIndex < currentWidths.Count - 1 Then upper = Math.Min(upper, currentWidths(blockIndex + 1))
+            If blockIndex > 0 Then upper = Math.Min(upper, currentWidths(blockIndex - 1))
+            If blockIndex < currentWidths.Count - 1 Then lower = Math.Max(lower, currentWidths(blockIndex + 1))
 
             Dim minStep As Integer = CInt(Math.Ceiling(lower / dx))
             Dim maxStep As Integer = CInt(Math.Floor(upper / dx))
@@ -714,9 +714,9 @@ Module MOD_GravityWallOptimizer
                 If MsgBox(msg, vbYesNo, ModMain.MyProgName & ": Optimization results") = vbYes Then
 
                     For I0 As Integer = 0 To P3.RT_WallSections(DS.Staging(iW).MyWall.MyRT_WallIndex).Blocks.Count - 1 'set all blocks of this wall
-                        ' Shifts Btop and b by the same amount, so Btop equals the chosen width
-                        ' and b keeps its offset. Btop 4, b 4.5 and width 5 give 5 and 5.5.
-                        Dim MyShiftOffset As Double = opt.BlockWidths(I0) - P3.RT_WallSections(DS.Staging(iW).MyWall.MyRT_WallIndex).Blocks(I0).Btop
+                        ' Shifts Btop and b by the same amount, so b equals the chosen width
+                        ' and Btop keeps its offset. b 4, Btop 4.5 and width 5 give 5 and 5.5.
+                        Dim MyShiftOffset As Double = opt.BlockWidths(I0) - P3.RT_WallSections(DS.Staging(iW).MyWall.MyRT_WallIndex).Blocks(I0).b
                         P3.RT_WallSections(DS.Staging(iW).MyWall.MyRT_WallIndex).Blocks(I0).Btop += MyShiftOffset
                         P3.RT_WallSections(DS.Staging(iW).MyWall.MyRT_WallIndex).Blocks(I0).b += MyShiftOffset
                     Next
