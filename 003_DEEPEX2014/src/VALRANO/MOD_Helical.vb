@@ -243,7 +243,7 @@ Partial Module MOD_Helical
 
             Select Case Shape
                 Case SHAPE_CIRCULAR
-                    RecalculateArea = 0.7853981633974483 * (MyI.ConvDX ^ 2) * (Dh ^ 2 - Ap) 'Eq (4.24)
+                    RecalculateArea = (MyI.ConvDX ^ 2) * (0.7853981633974483 * Dh ^ 2 - Ap) 'Eq (4.24)
                 Case SHAPE_RECT
                     RecalculateArea = (Dh * B - Ap) * MyI.ConvDX ^ 2
                 Case SHAPE_SQUARE
