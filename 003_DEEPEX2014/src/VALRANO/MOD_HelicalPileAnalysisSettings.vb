@@ -242,9 +242,7 @@ Public Module MOD_HelicalPileAnalysisSettings
 
         ''' <summary>
         ''' Copies field by field into an existing C2, so C2 must not be Nothing. A field added to
-        ''' this class is not copied unless it is also added here. TorqueRating,
-        ''' TorqueFactorProfile, PerformTorqueAnalysis, CPT_EstTipProperties and
-        ''' UseUltimateLoadTests are not among those copied.
+        ''' this class is not copied unless it is also added here.
         ''' </summary>
         Public Sub CopyTo(ByRef C2 As Helical_Analysis_Settings,
                           ByRef MyI As ProjectInformation)
@@ -346,6 +344,11 @@ Public Module MOD_HelicalPileAnalysisSettings
 
             C2.TimberPilesUseCMI = TimberPilesUseCMI
             C2.GroundModelTypeEC7_2023 = GroundModelTypeEC7_2023
+            C2.TorqueRating = TorqueRating
+            C2.TorqueFactorProfile = TorqueFactorProfile
+            C2.PerformTorqueAnalysis = PerformTorqueAnalysis
+            C2.CPT_EstTipProperties = CPT_EstTipProperties
+            C2.UseUltimateLoadTests = UseUltimateLoadTests
 
         End Sub
 
@@ -459,6 +462,8 @@ Public Module MOD_HelicalPileAnalysisSettings
             x.WriteElementString("DrilledPile_SteelADH", DrilledPile_SteelADH)
             x.WriteElementString("DrilledPile_NcrRock", DrilledPile_NcrRock)
             x.WriteElementString("DrilledPile_QRockMethod", DrilledPile_QRockMethod)
+            x.WriteElementString("DrilledPile_Cfactor_Rock", DrilledPile_Cfactor_Rock)
+            x.WriteElementString("DrilledPile_MethodSideRock", DrilledPile_MethodSideRock)
             x.WriteElementString("UseMobAxialForSTRcheckAxial", UseMobAxialForSTRcheckAxial)
             x.WriteElementString("IncludePileWeight", IncludePileWeight)
 
@@ -1304,6 +1309,11 @@ Public Module MOD_HelicalPileAnalysisSettings
                 End If
             End If
 
+            DXreport *= U.Dx
+            If DoRound Then
+                DXreport = Math.Round(DXreport, U.rDx)
+            End If
+
 
             If PYmult IsNot Nothing Then
                 For i As Integer = 0 To PYmult.GetUpperBound(0)
@@ -1353,15 +1363,14 @@ Public Module MOD_HelicalPileAnalysisSettings
             x.WriteElementString("MomentDirectionXX", MomentDirectionXX)
             x.WriteElementString("MomentDirectionYY", MomentDirectionYY)
 
-            WritePYmultToXM(x, "ID")
+            WritePYmultToXM(x, ID)
             x.WriteEndElement()
 
         End Sub
 
         ''' <summary>
         ''' Overwrites only fields whose elements are present. Missing elements keep the current
-        ''' values, which the caller has already set to defaults. MomentDirectionXX and
-        ''' MomentDirectionYY are written but not read here.
+        ''' values, which the caller has already set to defaults.
         ''' </summary>
         Public Sub ReadFromXML(ByRef w As XmlNode)
 
@@ -1401,6 +1410,10 @@ Public Module MOD_HelicalPileAnalysisSettings
                         DYN_dt = x.InnerText
                     Case "DYN_N"
                         DYN_N = x.InnerText
+                    Case "MomentDirectionXX"
+                        MomentDirectionXX = x.InnerText
+                    Case "MomentDirectionYY"
+                        MomentDirectionYY = x.InnerText
                 End Select
 
             Next
