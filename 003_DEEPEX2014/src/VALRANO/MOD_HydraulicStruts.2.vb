@@ -68,7 +68,7 @@ Namespace DEEPEX2014
                             If Pi > 0 Then
                                 If Pact > 0 Then
                                     'Pa is already found as a StressCheck
-                                    MyBM.StressCheck = Math.Min(MyBM.StressCheck, Pact * crc1 / Pi)
+                                    MyBM.StressCheck = Math.Max(MyBM.StressCheck, Pact * crc1 / Pi)
                                     MyBM.Pa = Math.Min(MyBM.Pa, Pi)
                                     crc2 = MyL.P / Pi
                                     If crc2 > MyBM.StressCheck Then
