@@ -37,7 +37,7 @@ Partial Module MOD_HydraulicStruts
             str = str & C.UseCapProfile & vbCrLf  'V20190911
 
             '##############################################################################
-            n = C.P.GetUpperBound(0)
+            If C.P Is Nothing Then n = -1 Else n = C.P.GetUpperBound(0)
             ' This writes the upper bound, not the count. CapProfileFromString reads it back and
             ' loops 0 To x, so -1 means no rows.
             str = str & n & vbCrLf
@@ -275,6 +275,8 @@ Partial Module MOD_HydraulicStruts
 
             End If
 
+            MyPenRED.Dispose()
+            SB.Dispose()
         End Sub
     End Class
 #End Region
