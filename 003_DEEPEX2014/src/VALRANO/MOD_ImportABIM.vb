@@ -365,9 +365,9 @@ Module MOD_ImportABIM
             Dim w As String()
             Dim W2 As String()
             Dim rEur As Double = -1
-            ' The line right after the START record is read without being parsed. Soil fields must
-            ' begin on the following line.
-            S = LineInput(nFile)
+            ' The first field line after the START record is read and parsed inside the loop
+            ' below.
+            S = ""
             ' END is tested only at the top of the loop. The END line itself passes once through
             ' the Select, where it matches no key.
             Do While (S.StartsWith("END") = False)
@@ -494,7 +494,7 @@ Module MOD_ImportABIM
             Dim I As Integer = 0
             Do
                 S = LineInput(nFile)
-                If S = "" Then
+                If S.Trim = "" Then
                 ElseIf S.Trim.StartsWith("*") Then
                 Else
                     S = RemoveExtraWhitespace(S)
@@ -588,7 +588,7 @@ Module MOD_ImportABIM
             ' In VB, comparing a string with Nothing also treats "" as equal. Empty lines
             ' therefore return Nothing here and compare equal to "" at the callers. Only spaces
             ' are collapsed; tabs stay inside tokens.
-            If _string = Nothing Or _string = " " Then Return Nothing
+            If _string = Nothing OrElse _string.Trim = "" Then Return Nothing
             _string = _string.Trim
             Dim MyWords As String() = _string.Split(" ")
             Dim MyString As String = Nothing
@@ -719,7 +719,12 @@ Module MOD_ImportABIM
                 TB(IND_TB).BM.Sxx = PipeSxx(TB(IND_TB).BM.D, TB(IND_TB).BM.tP, 3)
                 TB(IND_TB).BM.Zxx = PipeZ(TB(IND_TB).BM.D, TB(IND_TB).BM.tP, 3)
                 TB(IND_TB).BM.Syy = TB(IND_TB).BM.Sxx
-                TB(IND_TB).BM.Syy = TB(IND_TB).BM.Syy
+                TB(IND_TB).BM.Iyy = TB(IND_TB).BM.Ixx
+                TB(IND_TB).BM.Zyy = TB(IND_TB).BM.Zxx
+                TB(IND_TB).BM.rX = Math.Sqrt(TB(IND_TB).BM.Ixx / TB(IND_TB).BM.A)
+                TB(IND_TB).BM.rY = Math.Sqrt(TB(IND_TB).BM.Iyy / TB(IND_TB).BM.A)
+                TB(IND_TB).BM.J = PipeJ(TB(IND_TB).BM.D, TB(IND_TB).BM.tP, 3)
+                TB(IND_TB).BM.rT = Math.Sqrt(TB(IND_TB).BM.J / TB(IND_TB).BM.A)
                 TB(IND_TB).SteelMatIndex = MatchSTRmaterial(w(4), MST)
                 ' Rakers share the strut array, so their numbering continues after any struts
                 ' already read.
@@ -850,7 +855,7 @@ Module MOD_ImportABIM
                 TB(IND_TB).H = w(3)
                 TB(IND_TB).H *= MyI.ConvLD
                 TB(IND_TB).A = MyI.ConvLD * TB(IND_TB).H
-                TB(IND_TB).Ixx = TB(IND_TB).H ^ 4 * MyI.ConvLD / 12
+                TB(IND_TB).Ixx = TB(IND_TB).H ^ 3 * MyI.ConvLD / 12
                 SlabResetReinforcementLayers(TB(IND_TB), 0, 0)
                 ' Every slab gets the same default reinforcement: two #6 bars top and bottom with
                 ' cover 5. These come from the metric rebar table set up by the UNIT record.
@@ -1116,7 +1121,7 @@ Module MOD_ImportABIM
             End If
         End Sub
         Private Sub DeactivateSupports(ByRef L As String(), ByRef iST As Integer, ByRef DS As DesignSection, ByRef IndexSTR As Integer(), ByRef IndexSLB As Integer(), ByRef IndexTB As Integer(), ByRef IndexRAK As Integer())
-            Dim ind As Integer = L(2)
+            Dim ind As Integer
             Dim IsWallElement As Boolean = False
             ind -= 1
             Select Case L(1).ToUpper
@@ -1341,7 +1346,7 @@ Module MOD_ImportABIM
                     If WallSection.WallType = 4 And Wwidth > 0 Then
                         WallSection.Diaphragm(0).Bf = Wwidth / DS.ProjectInfo.ConvDX
                         WallSection.Swater = Wwidth
-                        WallSection.Diaphragm(0).Bf = WallSection.Diaphragm(0).Tw
+                        WallSection.Diaphragm(0).Tw = WallSection.Diaphragm(0).Bf
                     End If
                     ' Types 4 and 5 use a rectangular section: Ixx = H³·Bf/12 and area
                     ' S·W/ConvDX².
@@ -1630,7 +1635,7 @@ Module MOD_ImportABIM
             For ik = 0 To DS.GetNumberOfWalls()
                 DS.Staging(ik).MyWall.X = Math.Round(DS.Staging(ik).MyWall.X, 3)
             Next
-            For ik = 0 To DS.GetNumberOfWalls()
+            For ik = 0 To DS.Staging(0).S.Count - 1
                 Nleft = DS.Staging(0).S(ik).SurfaceL.GetUpperBound(0)
                 ' Each left surface ends exactly at the wall X, and the right surface starts 1
                 ' beyond it. The wall X is rounded to 3 places first so the points match it.
@@ -1639,7 +1644,7 @@ Module MOD_ImportABIM
             Next
 
             If DS.UseRightWall Then
-                For ik = 0 To DS.GetNumberOfWalls()
+                For ik = 0 To DS.Staging(1).S.Count - 1
                     Nleft = DS.Staging(1).S(ik).SurfaceL.GetUpperBound(0)
                     DS.Staging(1).S(ik).SurfaceL(0).X = DS.Staging(0).MyWall.X + 1
                     DS.Staging(1).S(ik).SurfaceL(Nleft).X = DS.Staging(1).MyWall.X
@@ -1728,8 +1733,8 @@ Module MOD_ImportABIM
         End Sub
         Private Sub ReadChange(ByRef L As String(), ByRef DS As DesignSection, ByRef iST As Integer)
             Dim i1 As Integer
-            ' Any failure in a CHANGE line jumps to the end. The change already added keeps
-            ' whatever fields were set before the failure.
+            ' Any failure in a CHANGE line jumps to the end, where the change added for that
+            ' line is removed again.
             On Error GoTo L34
             Dim indSL As Integer = -1
             indSL = DS.Soil_Changes.Count - 1
@@ -1786,7 +1791,9 @@ Module MOD_ImportABIM
             End Select
             DS.Soil_Changes(indSL).VAR = i1
             DS.Soil_Changes(indSL).VAL = L(4)
+            Exit Sub
 L34:
+            If indSL >= 0 Then DS.Soil_Changes.RemoveAt(indSL)
         End Sub
         Private Sub SetDefaultDesignSectionSettingsForABIM(ByRef DS As DesignSection, ByRef P3 As Project3D_Deep)
             ' These module settings are applied before reading, so records in the file can
