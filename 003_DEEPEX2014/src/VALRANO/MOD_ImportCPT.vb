@@ -523,6 +523,12 @@ Partial Module MOD_ImportCPT
                 ' objects, then the last slot is dropped. n must lie between 0 and UpperIdx.
                 For i = n To UpperIdx - 1
                     Copy(C1(i + 1), C1(i))
+                    C1(i).nKT = C1(i + 1).nKT
+                    C1(i).alpha = C1(i + 1).alpha
+                    C1(i).Maxqt = C1(i + 1).Maxqt
+                    C1(i).Maxfs = C1(i + 1).Maxfs
+                    C1(i).MaxU = C1(i + 1).MaxU
+                    C1(i).MinU = C1(i + 1).MinU
                 Next i
                 ReDim Preserve C1(UpperIdx - 1)
             End If
