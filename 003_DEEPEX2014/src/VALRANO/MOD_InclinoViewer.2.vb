@@ -317,6 +317,9 @@ Module MOD_InclinoViewer
             g.DrawLine(MyPen, P1, P2)
 
             g.DrawString(Me.Name, MyFontLarge, MySolidbrush, P1.X + 25, P1.Y + 5)
+            MySolidbrush.Dispose()
+            MyPen.Dispose()
+            MyPath.Dispose()
         End Sub
 
 
@@ -380,6 +383,9 @@ Module MOD_InclinoViewer
             g.DrawLine(MyPen, Xloc, Yloc, XLine, YLine)
 
             g.DrawString(Me.Name, MyFontLarge, MySolidbrush, Xloc + 25, Yloc + 5)
+            MySolidbrush.Dispose()
+            MyPen.Dispose()
+            MyPath.Dispose()
         End Sub
         ''' <summary>
         ''' Draws the inclinometer polar graph
@@ -423,8 +429,8 @@ Module MOD_InclinoViewer
                 P1.X = Xo + (Me.X_Point - Xref) * Scale * Math.Cos(AxAngle) + (Yref - Me.Y_Point) * Scale * Math.Sin(AxAngle)
                 P1.Y = Yo - (Me.X_Point - Xref) * Scale * Math.Sin(AxAngle) + (Yref - Me.Y_Point) * Scale * Math.Cos(AxAngle)
             Else
-                P1.X = Xo + (Xpixel1)
-                P1.Y = Yo + (Ypixel1)
+                P1.X = Xo + (Xpixel1 * Scale)
+                P1.Y = Yo + (Ypixel1 * Scale)
             End If
 
             P2 = P1
@@ -461,6 +467,9 @@ Module MOD_InclinoViewer
                 g.DrawString(KK, MyFont1, MySolidbrush, P2.X, P2.Y)
             End If
 L0:
+            If MyPen IsNot Nothing Then MyPen.Dispose()
+            If MySolidbrush IsNot Nothing Then MySolidbrush.Dispose()
+            If MyFont1 IsNot Nothing Then MyFont1.Dispose()
         End Sub
         ''' <summary>
         ''' Draws the polar vectors up until a time limit
@@ -551,10 +560,14 @@ L0:
 
                     Dim KK As String = "D=" & Math.Round((ZN.MyPolar.X(M) ^ 2 + ZN.MyPolar.Y(M) ^ 2) ^ 0.5)
                     g.DrawString(KK, MyFont1, MySolidbrush, P2.X, P2.Y)
+                    MyPath.Dispose()
 
                 End If
             End If
 L0:
+            If MyPen IsNot Nothing Then MyPen.Dispose()
+            If MySolidbrush IsNot Nothing Then MySolidbrush.Dispose()
+            If MyFont1 IsNot Nothing Then MyFont1.Dispose()
         End Sub
         ''' <summary>
         ''' Draws the polar vectors up until a time limit in GMAP mode
@@ -737,6 +750,9 @@ L0:
                 g.DrawString(KK, MyFont1, MySolidbrush, P2.X, P2.Y)
             End If
 L0:
+            If MyPen IsNot Nothing Then MyPen.Dispose()
+            If MySolidbrush IsNot Nothing Then MySolidbrush.Dispose()
+            If MyFont1 IsNot Nothing Then MyFont1.Dispose()
         End Sub
 
         Public Sub DrawInclinometerTopViewReadingGMP(ByRef g As Graphics, ByRef DT As Date, ByRef Xo As Integer, ByRef Yo As Integer,
