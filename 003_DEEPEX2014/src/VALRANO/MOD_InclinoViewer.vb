@@ -681,7 +681,7 @@ Partial Module MOD_InclinoViewer
                                         If DateTime.TryParseExact(TEXT, "dd/MM/yyyy HH:mm", Nothing, Globalization.DateTimeStyles.None, dt) Then
                                             R(ff).MyDate = dt
                                         End If
-                                        If DateTime.TryParseExact(TEXT, "dd.MM.yy", Nothing, Globalization.DateTimeStyles.None, dt) Then
+                                        If DateTime.TryParseExact(TEXT, "dd.MM.yy HH:mm", Nothing, Globalization.DateTimeStyles.None, dt) Then
                                             R(ff).MyDate = dt
                                         End If
                                     End If
@@ -925,12 +925,13 @@ Partial Module MOD_InclinoViewer
                                             Else
                                                 DateStr = dt.Day & "/" & dt.Month & "/" & dt.Year
                                             End If
-                                            ' dt.Date has no time part, so the time stored here is
-                                            ' always 00:00:00 whatever the file holds.
-                                            TimeStr = dt.Date.TimeOfDay.ToString()
+                                            ' The time stored here is the time of day read from
+                                            ' the file header.
+                                            TimeStr = dt.TimeOfDay.ToString()
                                         Else
                                             ' Continue For skips the rest of this file, so
                                             ' MyDataFile, Sa and Sb are not set for it.
+                                            TmpText.Close()
                                             Continue For
                                         End If
 
@@ -1191,7 +1192,7 @@ Partial Module MOD_InclinoViewer
                                 End While
 
                                 'No data table in the file: go to next file
-                                If headerFound = False Then Continue For
+                                If headerFound = False Then TmpText.Close() : Continue For
 
 
                                 ' With no per-reading constant the base is 1, so the result is 1 /
@@ -1751,6 +1752,7 @@ Partial Module MOD_InclinoViewer
 
                                     Dim gchar() As Char = {CChar(vbTab)}
                                     Dim D1r, D2r, B1r, B2r As Double
+                                    RecN = -1
 
                                     Do Until TmpText.EndOfStream
 
@@ -1824,6 +1826,7 @@ Partial Module MOD_InclinoViewer
                                 MyI.ReadingErrorLog.Add(Buffline)
                                 ' The file is skipped after logging, so its reading keeps no data
                                 ' file name or check sums from this pass.
+                                TmpText.Close()
                                 Continue For
 
                         End Select
@@ -1838,6 +1841,7 @@ Partial Module MOD_InclinoViewer
                         R(ff).MyMarker = ReadingN
                     End If
 
+                    TmpText.Close()
                     R(ff).MyDataFile = CurFile(ff)
                     ' Check sums are stored for every file that reaches this point, then cleared
                     ' for the next file.
