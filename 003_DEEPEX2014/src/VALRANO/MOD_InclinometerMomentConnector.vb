@@ -85,6 +85,7 @@ Public Module MOD_InclinometerMomentConnector
             Cln.ReportOnRotatedAxis = ReportOnRotatedAxis
             Cln.RotatedAxis = RotatedAxis
             Cln.DY = DY
+            Cln.dx_offset = dx_offset
             Cln.TYPE_INPUT_GRAPH = TYPE_INPUT_GRAPH
             Cln.EI = EI
             Cln.S = S
@@ -159,6 +160,8 @@ Public Module MOD_InclinometerMomentConnector
             M.Clear()
             Mmax = 0
             Mmin = 0
+            DxMin = 0
+            DXmax = 0
             ' With no readings the lists stay empty, but the fitting steps below still run on
             ' them.
             If iN1.Readings Is Nothing = False Then
@@ -281,6 +284,9 @@ Public Module MOD_InclinometerMomentConnector
             w.WriteElementString("WallTag", WallTag)
             w.WriteElementString("S", S)
             w.WriteElementString("dx_offset", dx_offset)
+            w.WriteElementString("TYPE_INPUT_GRAPH", TYPE_INPUT_GRAPH)
+            w.WriteElementString("EquationFit", EquationFit)
+            w.WriteElementString("FittingPoints", FittingPoints)
             ' WriteResults defaults to False and WriteListToXML does not pass it, so lists written
             ' that way carry settings only.
             If WriteResults Then
@@ -349,6 +355,12 @@ Public Module MOD_InclinometerMomentConnector
                         S = CDbl(wn.InnerText)
                     Case "dx_offset"
                         dx_offset = CDbl(wn.InnerText)
+                    Case "TYPE_INPUT_GRAPH"
+                        TYPE_INPUT_GRAPH = CInt(wn.InnerText)
+                    Case "EquationFit"
+                        EquationFit = CInt(wn.InnerText)
+                    Case "FittingPoints"
+                        FittingPoints = CInt(wn.InnerText)
                     Case "z"
                         MOD_XML.ReadDoubleListFromXML(wn, z)
                     Case "dx"
@@ -447,7 +459,7 @@ Public Module MOD_InclinometerMomentConnector
                 ' Moments are negated before plotting. z is indexed with M's index, so M must not
                 ' be longer than z.
                 LsMdim(q, 0) = -M(q)
-                LsZDim(q) = z(q) + DY
+                LsZDim(q) = z(q)
             Next
 
             Draw_NewSinglePointGraph(g,
@@ -544,11 +556,10 @@ Public Module MOD_InclinometerMomentConnector
             If OptConvertToUnitSystemUnits = False Then
                 For q = 0 To dx.Count - 1
                     LsMdim(q, 0) = dx(q)
-                    LsZDim(q) = z(q) + DY
+                    LsZDim(q) = z(q)
                 Next
             Else
-                ' Converting multiplies the scale by ConvLD/1000 rather than the values, and plots
-                ' z without the DY shift.
+                ' Converting multiplies the scale by ConvLD/1000 rather than the values.
                 If MyI.UnitSystem > 1 Then
                     Dim MCnv As Double = (1 / 1000) * MyI.ConvLD
                     SCLDraw1 = SCLDraw1 * MCnv
