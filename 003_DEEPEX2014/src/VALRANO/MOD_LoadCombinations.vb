@@ -109,8 +109,8 @@ Module MOD_LoadCombinations
         Dim dum As String = ""
         Dim i, j, k, kk As Integer
         Dim S(), P() As Integer
-        Dim nLines_max As Integer
-        Dim nSur_max As Integer
+        Dim nLines_max As Integer = -1
+        Dim nSur_max As Integer = -1
         Dim nLL, nS, n0 As Integer
         Dim n As Integer = DS.GetUpperBound(0)
         ' Takes the largest line-load and surcharge upper bound over all sections, so one
@@ -263,14 +263,18 @@ Module MOD_LoadCombinations
         'Created 6/15/2018
         Dim maxLF1 As Integer = -1
         ' maxLF1 and maxLF2 start at -1 so that sections without loads do not create entries.
-        ' Unlike the permutation routine, a Nothing Surcharges list is not caught here.
+        ' As in the permutation routine, a Nothing Surcharges list counts as none.
         Dim maxLF2 As Integer = -1
         Dim i1, i2 As Integer
         Dim n As Integer = DS.GetUpperBound(0)
         For i1 = 0 To n
             i2 = DS(i1).LineLoads.Count - 1
             maxLF1 = Math.Max(i2, maxLF1)
-            i2 = DS(i1).Surcharges.Count - 1
+            Try
+                i2 = DS(i1).Surcharges.Count - 1
+            Catch ex As Exception
+                i2 = -1
+            End Try
             maxLF2 = Math.Max(i2, maxLF2)
         Next
         'add one additional item
