@@ -121,6 +121,8 @@ Public Module MOD_MSE
             g.FillPath(MyB2, PathB)
 
             g.DrawPath(LinePen, PathB)
+            LinePen.Dispose()
+            PathB.Dispose()
 
 
         End Sub
@@ -426,8 +428,10 @@ Public Module MOD_MSE
                     Me.MyBlockRows(j).Blocks(0).Y(2) = y3(j)
                     Me.MyBlockRows(j).Blocks(0).X(3) = X4(j) - BB.Width
                     Me.MyBlockRows(j).Blocks(0).Y(3) = y4(j)
+                    Me.MyBlockRows(j).Blocks(0).Width = BB.Width
+                    Me.MyBlockRows(j).Blocks(0).Height = BB.Height
 
-                    Me.MyBlockRows(j).RefPoint.X = Xe(j)
+                    Me.MyBlockRows(j).RefPoint.X = Xe(j) - BB.Width
                     Me.MyBlockRows(j).RefPoint.Y = Ye(j)
 
                 Next
@@ -830,16 +834,17 @@ Public Module MOD_MSE
                     Dim NREP As Integer = CInt(Math.Round(dL(j) / BrickW, 0))
                     For k As Integer = 0 To NREP - 1
                         Dim NB As New BlockBox
-                        Me.MyBlockRows(j).Blocks(0).X(0) = Xs(j)
-                        Me.MyBlockRows(j).Blocks(0).Y(0) = Ys(j)
-                        Me.MyBlockRows(j).Blocks(0).X(1) = X3(j)
-                        Me.MyBlockRows(j).Blocks(0).Y(1) = y3(j)
-                        Me.MyBlockRows(j).Blocks(0).X(2) = X4(j)
-                        Me.MyBlockRows(j).Blocks(0).Y(2) = y4(j)
-                        Me.MyBlockRows(j).Blocks(0).X(3) = Xe(j)
-                        Me.MyBlockRows(j).Blocks(0).Y(3) = Ye(j)
-                        Me.MyBlockRows(j).Blocks(0).Width = dL(j)
-                        Me.MyBlockRows(j).Blocks(0).Height = BrickW
+                        NB.X(0) = Xs(j)
+                        NB.Y(0) = Ys(j)
+                        NB.X(1) = X3(j)
+                        NB.Y(1) = y3(j)
+                        NB.X(2) = X4(j)
+                        NB.Y(2) = y4(j)
+                        NB.X(3) = Xe(j)
+                        NB.Y(3) = Ye(j)
+                        NB.Width = dL(j)
+                        NB.Height = BrickW
+                        Me.MyBlockRows(j).Blocks.Add(NB)
                     Next
 
                     If Not Me.ReinforcementIsR Then
@@ -955,6 +960,8 @@ Public Module MOD_MSE
                         Next
 
                     Next
+                    MyBlockRowBrush.Dispose()
+                    MyHatchBrush.Dispose()
 
                 Case 2 '' panelized wall
                     Dim MyBlockRowBrush As New SolidBrush((Color.Black))
@@ -967,8 +974,11 @@ Public Module MOD_MSE
                             B.Draw_Blockbox(g, MyG, Xo, Yo, SCLX, SCLy, Color.Black, MyBlockRowBrush, MyHatchBrush, MyI)
                         Next
                     Next
+                    MyBlockRowBrush.Dispose()
+                    MyHatchBrush.Dispose()
 
             End Select
+            MyLinePen.Dispose()
         End Sub
 
 
