@@ -82,7 +82,7 @@ Partial Module MOD_NewDrawingFunctions
                     PCSUPINF = PCSUP
                 End If
                 wWX(2 * (i - 1) + 1) = X1 + MySP.Li(i - 1).Li * SX * Math.Cos(DEG * Math.PI / 180) * CosPH - PCSUPINF * SX * Math.Sin(DEG * Math.PI / 180)
-                wWY(2 * (i - 1) + 1) = Y1 + MySP.Li(i - 1).Li * SY * Math.Sin(DEG * Math.PI / 180) + PCSUPINF * SX * Math.Cos(DEG * Math.PI / 180) * CosPH
+                wWY(2 * (i - 1) + 1) = Y1 + MySP.Li(i - 1).Li * SY * Math.Sin(DEG * Math.PI / 180) + PCSUPINF * SY * Math.Cos(DEG * Math.PI / 180) * CosPH
                 If i = MySP.Li.Count And MySP.UseBelledCaisson Then
                     wWX(2 * (i - 1) + 2) = X1 + (MySP.Li(i - 1).Lf - MySP.BelledHeight) * SX * Math.Cos(DEG * Math.PI / 180) * CosPH - PCSUP * SX * Math.Sin(DEG * Math.PI / 180)
                     wWY(2 * (i - 1) + 2) = Y1 + (MySP.Li(i - 1).Lf - MySP.BelledHeight) * SY * Math.Sin(DEG * Math.PI / 180) + PCSUP * SX * Math.Cos(DEG * Math.PI / 180) * CosPH
@@ -92,7 +92,7 @@ Partial Module MOD_NewDrawingFunctions
                     wWY(2 * (i - 1) + 4) = Y1 + MySP.Li(i - 1).Lf * SY * Math.Sin(DEG * Math.PI / 180) + (MySP.BelledDiam / 2) * SX * Math.Cos(DEG * Math.PI / 180) * CosPH
                 Else
                     wWX(2 * (i - 1) + 2) = X1 + MySP.Li(i - 1).Lf * SX * Math.Cos(DEG * Math.PI / 180) * CosPH - PCSUP * SX * Math.Sin(DEG * Math.PI / 180)
-                    wWY(2 * (i - 1) + 2) = Y1 + MySP.Li(i - 1).Lf * SY * Math.Sin(DEG * Math.PI / 180) + PCSUP * SX * Math.Cos(DEG * Math.PI / 180) * CosPH
+                    wWY(2 * (i - 1) + 2) = Y1 + MySP.Li(i - 1).Lf * SY * Math.Sin(DEG * Math.PI / 180) + PCSUP * SY * Math.Cos(DEG * Math.PI / 180) * CosPH
                 End If
             Next
 
@@ -113,6 +113,7 @@ Partial Module MOD_NewDrawingFunctions
             GRP.Reset()
             GRP.AddLines(PTS)
             GRP.CloseFigure()
+            MyP.Dispose()
         End Sub
 
     End Class
