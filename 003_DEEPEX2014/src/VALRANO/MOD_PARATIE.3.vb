@@ -1812,7 +1812,7 @@ Partial Module MOD_PARATIE
                 ' is cancelled with a zero surcharge.
                 If (Errormsg <> S1R Or F1 = 0) Then
                     If (S1R <> "" And Errormsg = "") Then
-                        ImposedSurchargeLeft = DS.Staging(0).S(F1).GetExcavationLevel
+                        ImposedSurchargeLeft = DS.Staging(1).S(F1).GetExcavationLevel
                         S1R = PARATIE_ADD_Surcharge(0.0, ImposedSurchargeLeft, 0.0, ImposedSurchargeLeft)
                         S1 = S1 & TABstring & S1R
                     Else
@@ -1957,7 +1957,7 @@ Partial Module MOD_PARATIE
                                    Soilcode0.S(0).F_DriveEarth, TABstring)   ' MOD LL COMBO 10/13/18
                             End If
 
-                            S1 = S1 & TABstring & TABstring & "load step " & DS_String(DS.LineLoads(II).WallIndex) & " " & DS.LineLoads(II).Z(F1) & " 1 " & DS.LineLoads(II).Px(F1) * LoadFactor & vbCrLf
+                            S1 = S1 & TABstring & TABstring & "load step " & DS_String(Math.Max(DS.LineLoads(II).WallIndex, 0)) & " " & DS.LineLoads(II).Z(F1) & " 1 " & DS.LineLoads(II).Px(F1) * LoadFactor & vbCrLf
                         End If
                     Next
                 End If
