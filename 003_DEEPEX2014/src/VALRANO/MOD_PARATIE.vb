@@ -175,8 +175,7 @@ Partial Module MOD_PARATIE
         Dim myCOMMENT0 As Boolean = True
         Dim myCOMMENT_DEEP As Boolean
 
-        ' Any exception ends generation silently. The text built for the supports before the
-        ' failing one is still returned.
+        ' Any exception ends generation and is passed on to the caller.
         Try
 
             ' SP_I and SP_ADD are read with the same index as SP_NAME, so they need at least as
@@ -425,6 +424,7 @@ Partial Module MOD_PARATIE
 
                     For i = 0 To NS1
                         MySTRING = ""
+                        myCOMM = ""
                         mSPx = SP(SP_I(i)).Index
                         m_ttype = SP(SP_I(i)).Type
                         mSPi = SP_I(i)
@@ -505,10 +505,10 @@ Partial Module MOD_PARATIE
             End Select
 
         Catch ex As Exception
+            Throw
         End Try
 
-        ' Returns the accumulated text. It is empty when there are no supports or when the first
-        ' one fails.
+        ' Returns the accumulated text. It is empty when there are no supports.
         Return myTEXT
 
     End Function
