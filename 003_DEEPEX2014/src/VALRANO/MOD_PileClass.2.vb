@@ -107,6 +107,8 @@ Partial Module MOD_PileClass
             capTXT = "Fshaft= " & Math.Round(FXshaft, Project3D.GeneralInfo.RoundF) & Project3D.GeneralInfo.UnitF
 
             g.DrawString(capTXT, MyFont, Brushes.Black, x2, y2)
+            MyPen.Dispose()
+            MyBrush.Dispose()
 
         End Sub
 
@@ -216,6 +218,9 @@ Partial Module MOD_PileClass
             path.CloseFigure()
 
             g.DrawPath(MyPen, path)
+            path.Dispose()
+            MyPen.Dispose()
+            MyBrush.Dispose()
 
         End Sub
 
