@@ -355,7 +355,7 @@ Namespace DEEPEX2014
                         If tempUserCode.HasAASHTOdefs = True Then
 
                             FS_LoadDirectionSign = tempUserCode.S(0).FS_DeadLoad.ValMax
-                            FS_LoadDirectionSign2 = tempUserCode.S(0).FS_DeadLoad.ValMin
+                            FS_LoadDirectionSign2 = 1.0# / tempUserCode.S(0).FS_DeadLoad.ValMin
 
                         End If
                     End If
@@ -364,8 +364,8 @@ Namespace DEEPEX2014
                     MyXL.Add_TwoParameterAdd("R", "GEO.ULT.TENSION.W", "R", "GEO.ULT.TENSION", "PILE", "WEIGHT", Math.Round(HRES.PultGEOtension(MyN), DS.ProjectInfo.RoundF), DS.ProjectInfo.UnitF)
                     ' Ultimate tension gets the full weight, design tension gets the weight
                     ' divided by the favorable factor. For example, weight 20 with FS 2 adds 10,
-                    ' and with a minimum dead load factor of 0.9 it adds about 22.2. A zero factor
-                    ' gives Infinity.
+                    ' and with AASHTO definitions the weight is multiplied by the minimum dead load
+                    ' factor, so 0.9 adds 18. A zero non-AASHTO factor gives Infinity.
                     HRES.PallGEOtension(MyN) += HP.PileWeight / FS_LoadDirectionSign2 '2 load per pile does not apply because we are designing for the extreme case
                     ' The report label rounds 1/FS to three decimals, so FS 2 shows 0.5.
                     MyXL.Add_TwoParameterAdd("R", "GEO.ALL.TENSION.W", "R", "GEO.ULT.TENSION", Math.Round(1 / FS_LoadDirectionSign2, 3) & " x PILE", "WEIGHT", Math.Round(HRES.PallGEOtension(MyN), DS.ProjectInfo.RoundF), DS.ProjectInfo.UnitF)
