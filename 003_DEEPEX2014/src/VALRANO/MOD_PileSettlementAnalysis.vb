@@ -107,7 +107,7 @@ Partial Module MOD_PileSettlementAnalysis
                     CalculateCapacitiesBase(DS1, P3.HelicalAnchors, P3.Borings(DS1.BoringIndex), tempSoils, TempMyXML_Result, SP, RES, nact, HA, OptionLimitSVEtoTopOfPile, P3)
                     j = j + 1
                     ReDim Preserve RES.FdepthCOMP(j), RES.FdepthCOMP_ULT(j), RES.FdepthTEN(j), RES.FdepthTEN_ULT(j), RES.Zdepth(j)
-                    RES.Zdepth(j) = Lfix
+                    RES.Zdepth(j) = LfreeMax + Lfix
                     RES.FdepthCOMP(j) = Array_FindMin(RES.PallGEO)
                     RES.FdepthCOMP_ULT(j) = Array_FindMin(RES.PultGEO)
                     RES.FdepthTEN(j) = Array_FindMin(RES.PallGEOtension)
@@ -144,7 +144,7 @@ Partial Module MOD_PileSettlementAnalysis
                     CalculateCapacitiesBase(DS1, P3.HelicalAnchors, P3.Borings(DS1.BoringIndex), tempSoils, TempMyXML_Result, SP, RES, nact, HA, OptionLimitSVEtoTopOfPile, P3)
                     j = j + 1
                     ReDim Preserve RES.FdepthCOMP(j), RES.FdepthCOMP_ULT(j), RES.FdepthTEN(j), RES.FdepthTEN_ULT(j), RES.Zdepth(j)
-                    RES.Zdepth(j) = Lfix
+                    RES.Zdepth(j) = LfreeMax + Lfix
                     RES.FdepthCOMP(j) = Array_FindMin(RES.PallGEO)
                     RES.FdepthCOMP_ULT(j) = Array_FindMin(RES.PultGEO)
                     RES.FdepthTEN(j) = Array_FindMin(RES.PallGEOtension)
@@ -235,7 +235,7 @@ getout:
         Public Sub CalculateInstallationTorqueDepthAnalysis(ByRef DS As DesignSection, ByRef tempSoils As List(Of Soil), ByRef SP1 As Helical_Pile, ByRef DepthMax As Double, ByRef DSTEP As Double, ByRef HA As Helical_Analysis_Settings, ByRef RES As HelicalPileResults, ByRef OptionLimitSVEtoTopOfPile As Boolean, ByRef P3 As Project3D_Deep)
             Dim SP As New Helical_Pile
             Dim dummy As Integer = -1
-            P3.HelicalAnchors(SP.Index).ResetNumberOfPlates(dummy)
+            P3.HelicalAnchors(SP1.Index).ResetNumberOfPlates(dummy)
             Helical_Pile.CopySupport(SP1, SP, False, True)
             ' Reduced to a single stage, matching the stage index 0 passed to the capacity and
             ' torque calls below.
@@ -274,11 +274,11 @@ getout:
             For Lstep As Double = LplatesMax To Lmax Step DSTEP
                 SP.Lfix = Lstep
                 Try
-                    ' A failed capacity calculation is ignored, and this depth is still recorded
-                    ' from whatever RES holds.
+                    ' A failed capacity calculation skips this depth, so nothing is recorded
+                    ' for it.
                     CalculateCapacitiesForTorque(0, DS, P3.HelicalAnchors, P3.Borings(DS.BoringIndex), tempSoils, SP, HA, RES, OptionLimitSVEtoTopOfPile, P3)   'change list parameters only
                 Catch ex As Exception
-                    j = j
+                    Continue For
                 End Try
 
 
@@ -297,17 +297,18 @@ getout:
                     j = j
                 End Try
             Next
-            NumResults = ZtorqueTemp.GetUpperBound(0)
-            If ZtorqueTemp(NumResults) < Lmax Then
+            NumResults = If(ZtorqueTemp Is Nothing, -1, ZtorqueTemp.GetUpperBound(0))
+            If NumResults < 0 OrElse ZtorqueTemp(NumResults) < Lmax Then
                 SP.Lfix = Lfix
                 CalculateCapacitiesForTorque(0, DS, P3.HelicalAnchors, P3.Borings(DS.BoringIndex), tempSoils, SP, HA, RES, OptionLimitSVEtoTopOfPile, P3)   'change list parameters only
                 j = j + 1
                 ReDim Preserve RES.FdepthCOMP(j), RES.FdepthTEN(j), ZtorqueTemp(j), RES.TtorqueCalc(j)
-                ZtorqueTemp(j) = Lfix
+                ZtorqueTemp(j) = LfreeMax + Lfix
                 RES.FdepthCOMP(j) = Array_FindMin(RES.PallGEO)
                 RES.FdepthTEN(j) = Array_FindMin(RES.PallGEOtension)
                 RES.TtorqueCalc(j) = CalculateTorqueInstallation(0, P3.HelicalAnchors(SP.Index), DS, RES.StressPoints(0), SP, HA, RES)
             End If
+            NumResults = ZtorqueTemp.GetUpperBound(0)
 
             'Output ready for graphics routine:
             ReDim RES.Ztorque(NumResults)
