@@ -489,6 +489,7 @@ Partial Module MOD_ProjectManagement
                 g.DrawString(strg1, f1, Brush2, xth - strg1.Length * 3, yth2 + 2)
 
             End If
+            squigelPathT.Dispose()
 
         End If
 
@@ -631,6 +632,13 @@ Partial Module MOD_ProjectManagement
         Catch ex As Exception
             MsgBox(ex.ToString)
         End Try
+
+        myPath.Dispose()
+        pen.Dispose()
+        Brush2.Dispose()
+        brush1.Dispose()
+        f1.Dispose()
+        g.Dispose()
 
     End Sub
 
