@@ -192,7 +192,7 @@ Partial Module MOD_PyPile
 
             PileSections.Add(New SteelSolidSquare)
 
-            PileSections(PileSections.Count - 1).inputSteelSolidSquare(materials(0).id, 0, section.Dp * Dx, section.Tp * Dx, 0, 0, 0, 0)
+            PileSections(PileSections.Count - 1).inputSteelSolidSquare(materials(0).id, 0, section.Dp * Dx, section.E * E, 0, 0, 0, 0)
             If pile.ShaftIsGrouted = True Then
                 groutS = pile.Lfree
                 groutF = pile.Lfree + pile.Lfix - pile.ShaftGrout_Offset
