@@ -124,11 +124,11 @@ Partial Module MOD_RCsolver_Calculations
 
                 ' Ast_comp is ByRef and is the way the compression steel area reaches the caller.
                 ' The 0.85 fc term subtracts the concrete displaced by the bars.
-                Ast_comp = MuS * MyI.ConvLD / (MyI.ConvFY * (Fs - 0.85 * Fc) * (d - dtop) * MyC.Fb)
+                Ast_comp = MuS / (MyI.ConvFY * (Fs - 0.85 * Fc) * (d - dtop) * MyC.Fb)
 
                 'D.Required steel area----------------------------------------------------------------------------------------------------------------------------------------------------------------------------------------------------
-                Dim As1 As Double = MuS * MyI.ConvLD / (Fy * MyI.ConvFY * (d - Cs / 2) * MyC.Fb)
-                Dim As2 As Double = MuS * MyI.ConvLD / (Fy * MyI.ConvFY * (d - dtop) * MyC.Fb)
+                Dim As1 As Double = MuC / (Fy * MyI.ConvFY * (d - Cs / 2) * MyC.Fb)
+                Dim As2 As Double = MuS / (Fy * MyI.ConvFY * (d - dtop) * MyC.Fb)
                 'Return required steel area for each case-------------------------------------------------------------------------------------------------------------------------------------------------------------
 
                 Ast1 = As1 + As2
@@ -401,7 +401,7 @@ Partial Module MOD_RCsolver_Calculations
             If MyI.UnitSystem > 1 Then
                 ' The formula is written for d in inches, so d is first brought to the base
                 ' system.
-                dd = dd * UnitConvert(0).Dx / UnitConvert(MyI.UnitSystem - 1).Dx
+                dd = dd * UnitConvert(MyI.UnitSystem - 1).Dx / UnitConvert(0).Dx
             End If
             Dim Lamda As Double
             ' For example, d = 10 in gives 1.0 and d = 30 in gives sqrt(0.5), about 0.707. Depths
