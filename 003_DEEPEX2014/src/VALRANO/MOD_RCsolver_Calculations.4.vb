@@ -65,7 +65,7 @@ Partial Module MOD_RCsolver_Calculations
 
             ' The result is left in MPa only for unit system 2. Any other system is rescaled by
             ' the ratio of fc factors.
-            If MyI.UnitSystem <> 2 Then Td *= UnitConvert(1).fc / UnitConvert(MyI.UnitSystem).fc
+            If MyI.UnitSystem <> 2 Then Td *= UnitConvert(1).fc / UnitConvert(MyI.UnitSystem - 1).fc
             Return Td
 
         End Function
