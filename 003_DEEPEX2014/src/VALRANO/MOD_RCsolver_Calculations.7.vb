@@ -332,7 +332,7 @@ Partial Module MOD_RCsolver_Calculations
             csec.Copy(newSec)
 
             newSec.H = newSec.H - dH
-            newSec.A *= (csec.A * newSec.H / csec.H)
+            newSec.A *= (newSec.H / csec.H)
             Dim maxT As Double = 0
             If (OptReduceBottom) Then
 
@@ -670,8 +670,8 @@ Partial Module MOD_RCsolver_Calculations
             Dim theVal As Double
 
             Plist.Add(New Dpoint With {.X = 0, .Y = 1.0})
-            Plist.Add(New Dpoint With {.X = 50, .Y = 1.0})
-            Plist.Add(New Dpoint With {.X = 20, .Y = 0.75})
+            Plist.Add(New Dpoint With {.X = 20, .Y = 1.0})
+            Plist.Add(New Dpoint With {.X = 50, .Y = 0.75})
             Plist.Add(New Dpoint With {.X = 400, .Y = 0.75})
             Plist.Add(New Dpoint With {.X = 800, .Y = 0.15})
             Plist.Add(New Dpoint With {.X = 1200, .Y = 0})
