@@ -388,7 +388,7 @@ Partial Module MOD_RCsolver_Calculations
                 ws = Return_Asw(MyCE, Txt, MyI, MyXML)
             Else
                 'slab: use the bars at the given spacing
-                If MyCE.Sh > 0 Or MyCE.Sv > 0 Then
+                If MyCE.Sh > 0 AndAlso MyCE.Sv > 0 Then
                     ' Shear steel per unit length is Ast * Bf / Sv. For example, Ast = 113, Bf =
                     ' 1000 and Sv = 200 give ws = 565. The result is in whatever units the section
                     ' stores.
@@ -473,7 +473,7 @@ Partial Module MOD_RCsolver_Calculations
             If FckN <= 50 Then
                 Return A1
             Else
-                Return 0.002 + 0.00085 * (FckN - 50) ^ 0.53
+                Return 0.002 + 0.000085 * (FckN - 50) ^ 0.53
             End If
         End Function
         ''' <summary>
