@@ -89,7 +89,7 @@ Partial Module MOD_RCsolver_Calculations
                 ' and MaxReb, so both range tests admit the same bars.
                 For TempInteger1 = 0 To IndexMin
                     If MySizeStandard = E_Standards.UNDEFINED Or MOD_Concrete.Rebars(TempInteger1).Standard = MySizeStandard _
-                        Or System.Math.Min(MOD_Concrete.Rebars(IndexMinTop).Standard, MySizeStandard) = E_Standards.Both Then
+                        Or System.Math.Min(MOD_Concrete.Rebars(TempInteger1).Standard, MySizeStandard) = E_Standards.Both Then
                         If MOD_Concrete.Rebars(TempInteger1).D >= MinRebMaxMin And
                           MOD_Concrete.Rebars(TempInteger1).D <= MaxRebMaxMin Then
                             If MOD_Concrete.Rebars(TempInteger1).D >= MinReb And
@@ -366,6 +366,9 @@ Partial Module MOD_RCsolver_Calculations
                         End If
                     End If 'ENF IF IsInterested_FLEXURE_1_Combo_Solved
                     '    
+                    If OP_AsPlaced Is Nothing OrElse OP_AsPlaced_List_M2 Is Nothing Then
+                        Exit Function
+                    End If
                     SortReinforcementOptionsList(OP_RebarIndex_List_M1, OP_AsPlaced, OP_No_Of_Bars_List_M1, 10)
                     SortReinforcementOptionsList(OP_RebarIndex_List_M2, OP_AsPlaced_List_M2, OP_No_Of_Bars_List_M2, 10)
                     GenerateReinforcementOptionStrings(OP_AsPlaced, OP_No_Of_Bars_List_M1, OP_RebarIndex_List_M1, MyI, NODescriptionList)
@@ -440,7 +443,7 @@ Partial Module MOD_RCsolver_Calculations
                             If MOD_Concrete.Rebars(K).IsMesh Then Continue For
                         End If
                         If MySizeStandard = E_Standards.UNDEFINED Or MOD_Concrete.Rebars(K).Standard = MySizeStandard _
-                        Or System.Math.Min(MOD_Concrete.Rebars(i).Standard, MySizeStandard) = E_Standards.Both Then
+                        Or System.Math.Min(MOD_Concrete.Rebars(K).Standard, MySizeStandard) = E_Standards.Both Then
                             If MOD_Concrete.Rebars(K).D >= MinRebBot And
                                   MOD_Concrete.Rebars(K).D <= MaxRebBot Then
                                 If MOD_Concrete.Rebars(K).D >= MinReb And
@@ -501,7 +504,7 @@ Partial Module MOD_RCsolver_Calculations
                             If MOD_Concrete.Rebars(K).IsMesh Then Exit For
                         End If
                         If MySizeStandard = E_Standards.UNDEFINED Or MOD_Concrete.Rebars(K).Standard = MySizeStandard _
-                        Or System.Math.Min(MOD_Concrete.Rebars(i).Standard, MySizeStandard) = E_Standards.Both Then
+                        Or System.Math.Min(MOD_Concrete.Rebars(K).Standard, MySizeStandard) = E_Standards.Both Then
                             If MOD_Concrete.Rebars(K).D >= MinRebBot And
                                   MOD_Concrete.Rebars(K).D <= MaxRebBot Then
                                 If MOD_Concrete.Rebars(K).D >= MinReb And
@@ -578,7 +581,7 @@ Partial Module MOD_RCsolver_Calculations
                 Dim UBMRebars As Integer = MOD_Concrete.Rebars.GetUpperBound(0)
                 For K = 0 To UBMRebars
                     If MySizeStandard = E_Standards.UNDEFINED Or MOD_Concrete.Rebars(K).Standard = MySizeStandard _
-                        Or System.Math.Min(MOD_Concrete.Rebars(i).Standard, MySizeStandard) = E_Standards.Both Then
+                        Or System.Math.Min(MOD_Concrete.Rebars(K).Standard, MySizeStandard) = E_Standards.Both Then
                         If MOD_Concrete.Rebars(K).D >= MinRebBot And
                                   MOD_Concrete.Rebars(K).D <= MaxRebBot Then
                             If MOD_Concrete.Rebars(K).D >= MinReb And
