@@ -177,6 +177,7 @@ Partial Module MOD_RT_WALL
             ' The surcharge sign follows AlphaFactor and is clipped at zero: with -1 a pressure p
             ' gives p, with +1 it gives -p and so 0.
             AkeaPw = Math.Max(-AkeaPw * AlphaFactor, 0.0#)
+            RB.qx(j, 0) = AkeaPw
 
             For j = 0 To VER_Ndiv - 1
                 jp = j + 1
@@ -184,7 +185,7 @@ Partial Module MOD_RT_WALL
                 ' Pressure is clipped at zero so a cohesive tension zone adds no force.
                 ' AlphaFactor is -1 for the active case, which subtracts 2c√Ka.
                 Dim PSI_A0 As Double = Math.Max(Ka(j) * SVE_V(j) + AlphaFactor * 2 * SOILC_(j) * Math.Sqrt(Ka(j)), 0.0#)
-                Dim PSI_B0 As Double = Math.Max(Ka(jp) * SVE_V(jp) + AlphaFactor * 2 * SOILC_(j) * Math.Sqrt(Ka(j)), 0.0#)
+                Dim PSI_B0 As Double = Math.Max(Ka(jp) * SVE_V(jp) + AlphaFactor * 2 * SOILC_(jp) * Math.Sqrt(Ka(jp)), 0.0#)
 
                 If AddWaterB Then
                     PSI_A0 += Uw(j)
@@ -198,7 +199,7 @@ Partial Module MOD_RT_WALL
 
                 AkeaPwNext = MOD_DesignSections.Calculate_SX3D_AtPoint(MyN, P3.Buildings, P3.Footings, DS.LineLoads, DS.Surcharges, xs, MyW.Y, VER_array(jp), XP(jp), ST, MyW, DS, Dir_alphaV, THETArad, tempUserCode, DR_Side, SoilCase1, UseStandardFactorB, StandardFactor, False, SoilCase, P3, 0)
                 AkeaPwNext = Math.Max(-AkeaPwNext * AlphaFactor, 0.0#)
-                RB.qx(j, 0) = AkeaPwNext
+                RB.qx(jp, 0) = AkeaPwNext
 
                 ' Wall friction uses the earth pressure (plus water when added) before the
                 ' surcharge is added, and it goes out through FZfriction only in this branch.
@@ -227,7 +228,7 @@ Partial Module MOD_RT_WALL
             If FZW <> 0 Then
                 Ycenter = DeltaX / FZW
             Else
-                Ycenter = yt + (yt - ys) / 2.0
+                Ycenter = ys + (yt - ys) / 2.0
             End If
             FZfriction = Fdrive
             GoTo WaterForces
