@@ -453,12 +453,14 @@ Partial Module MOD_RT_WALL
             ' or Nothing.
             w.WriteAttributeString("ID", CStr(N))
             Dim A As Integer
+            Dim rebOpen As Boolean = False
             Try
                 w.WriteElementString("Points", CStr(N))
                 If (N >= 0) Then
                     A = N
                     For i = 0 To A
                         w.WriteStartElement("REB")
+                        rebOpen = True
                         w.WriteAttributeString("ID", CStr(i))
                         MOD_Concrete.WriteRebarToXML(w, i, REB(i), "Rebar_steel")
                         w.WriteElementString("REB_C", CStr(REB_C(i)))
@@ -467,9 +469,11 @@ Partial Module MOD_RT_WALL
                         w.WriteElementString("REB_Use", CStr(REB_Use(i)))
                         w.WriteElementString("REB_Ast", CStr(REB_Ast(i)))
                         w.WriteEndElement()
+                        rebOpen = False
                     Next i
                 End If
             Catch ex As Exception
+                If rebOpen Then w.WriteEndElement()
 
             End Try
             w.WriteEndElement()
