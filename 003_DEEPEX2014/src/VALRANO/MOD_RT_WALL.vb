@@ -53,6 +53,7 @@ Partial Module MOD_RT_WALL
         Dim d1 As Double
         Dim d2 As Double
         For g = 0 To R.RL.GetUpperBound(0)
+            k = 0
             j = R.RL(g).sxi.GetUpperBound(0)
             For i = 0 To j - 1
                 Select Case True
@@ -70,8 +71,8 @@ Partial Module MOD_RT_WALL
                                     If d1 <= d2 Then R.RL(g).yp(i) = MyB.MyLayers(k + 1).EL
                                     If d1 > d2 Then R.RL(g).yp(i + 1) = MyB.MyLayers(k + 1).EL
                                     ' k advances after each snap, so a boundary is used once. It
-                                    ' is capped at Nlayers and not reset between lines, so each
-                                    ' line starts from where the previous one stopped.
+                                    ' is capped at Nlayers and reset to zero at the start of
+                                    ' each line.
                                     k = k + 1
                                     If k > MyB.Nlayers Then k = MyB.Nlayers
                                 End If
@@ -102,7 +103,7 @@ Partial Module MOD_RT_WALL
         Try
             Dim nn As Integer = R.RebarSets.Count - 1
 
-            R.ResizeReinforcementSet(nn, False)
+            R.ResizeReinforcementSet(Math.Max(nn, n), False)
             If nn < n Then
                 For i = nn + 1 To n
                     R.RebarSets(i) = R.RebarSets(nn).clone
@@ -166,6 +167,7 @@ Partial Module MOD_RT_WALL
             YP(i) = YD(0)
         Next i
         If Beta <> 0 Then Rotate_CoordinatesMult(XP, YP, X1, Y1, Beta)
+        MyPen.Dispose()
     End Sub
 
     Public Sub Set_RT_WallBaseUserLines(ByRef R As RT_Wall)
@@ -346,8 +348,8 @@ ByRef MySoils As List(Of Soil), ByRef tempUserCode As General_SoilCode, ByVal My
                     ' A level line gets the same soil on both sides. At a layer change, soil is
                     ' sampled 0.01 below the point.
                     If R.RL(k).yp(0) = R.RL(k).yp(j) Then
-                        R.RL(k).ci(i) = TestSoil.c * DS.ProjectInfo.ConvC
-                        R.RL(k).cj(i) = TestSoil.c * DS.ProjectInfo.ConvC
+                        R.RL(k).ci(i) = TestSoil.c / DivideU
+                        R.RL(k).cj(i) = TestSoil.c / DivideU
                         R.RL(k).fri(i) = TestSoil.FR
                         R.RL(k).frj(i) = TestSoil.FR
                         If LayerI > 1 Then
@@ -460,6 +462,7 @@ ByRef MySoils As List(Of Soil), ByRef tempUserCode As General_SoilCode, ByVal My
             y1 = R.RL(j).yp(0)
             x2 = R.RL(j).xp(PC)
             y2 = R.RL(j).yp(PC)
+            dfkh = 0.5 * (x1 + x2)
             Sxveb = R.RL(j).sveb(PC / 2, n)
 
             For i = 0 To PC
