@@ -66,15 +66,15 @@ Partial Module MOD_ResultsFile
                 e += "BetaL(rad)" & D
                 e += "BetaR(rad)" & vbNewLine
 
-                ' BL and BR are resized to exactly nN+1 entries so the rows below can index them.
-                ' ReDim Preserve also shortens a longer array, and the change stays in MyW.
+                ' BL and BR are extended to at least nN+1 entries so the rows below can index them.
+                ' A longer array is left as it is, and an extension stays in MyW.
                 ' Example: 24 entries (upper bound 23) with nN = 24 gives 25 entries, with BL(24)
                 ' copied from BL(23). With nN = 0 the copy reads index -1 and lands in the Catch.
-                If MyW.BL.GetUpperBound(0) <> nN Then
+                If MyW.BL.GetUpperBound(0) < nN Then
                     ReDim Preserve MyW.BL(nN)
                     MyW.BL(nN) = MyW.BL(nN - 1)
                 End If
-                If MyW.BR.GetUpperBound(0) <> nN Then
+                If MyW.BR.GetUpperBound(0) < nN Then
                     ReDim Preserve MyW.BR(nN)
                     MyW.BR(nN) = MyW.BR(nN - 1)
                 End If
