@@ -134,6 +134,7 @@ Partial Module MOD_ResultsFile
                         MS = MS & UnitForce & D
                         MS = MS & UnitForce & D
                         MS = MS & unitdistance & D
+                        If yesSlave = True Then MS = MS & unitdistance & D
                         MS = MS & UnitForce & D
                         MS = MS & UnitArea & D
                         MS = MS & UnitArea & D
@@ -363,7 +364,7 @@ Partial Module MOD_ResultsFile
                     If OptionWriteStartEnd = False Then
                         e = e & nST & vbCrLf
                     Else
-                        e = e & "NODES: " & Me.nST & vbCrLf
+                        e = e & "NODES: " & nST & vbCrLf
                     End If
                     e = e & "* results for this wall do not exist." & vbCrLf
                 End Try
