@@ -160,7 +160,7 @@ Public Module MOD_RoutingTransportation
                 .locations = locationlist,
                 .options = Options}
             'request region
-            Dim Stra As String = "http://www.mapquestapi.com/directions/v2/routematrix?key="
+            Dim Stra As String = "https://www.mapquestapi.com/directions/v2/routematrix?key="
             Dim url As String = Stra + api_key
 
             ' serialize
@@ -277,13 +277,15 @@ Public Module MOD_RoutingTransportation
             End Select
             'API webrequest routing
             ' request
-            Dim Stra As String = "http://www.mapquestapi.com/directions/v2/route?key="
+            Dim Stra As String = "https://www.mapquestapi.com/directions/v2/route?key="
             Dim strb As String = "&from=" & StartingPoint.Lat & "," & StartingPoint.Lng & "&to=" & EndPoint.Lat & "," & EndPoint.Lng & "&unit=" & Unit_Value & "&routeType=" & Route_TypeValue & "&avoidTimedConditions=true&doReverseGeocode=false"
             Dim url As String = Stra + api_key + strb
-            Dim WC As WebClient = New WebClient
-            ' DownloadString throws on an HTTP error, so a failed request surfaces as an exception
-            ' rather than as an empty route.
-            Dim downloadedString As Object = WC.DownloadString(url)
+            Dim downloadedString As Object
+            Using WC As WebClient = New WebClient
+                ' DownloadString throws on an HTTP error, so a failed request surfaces as an exception
+                ' rather than as an empty route.
+                downloadedString = WC.DownloadString(url)
+            End Using
             Dim jsondataDecoded As Object = Newtonsoft.Json.Linq.JObject.Parse(downloadedString)
             Dim T2 As Newtonsoft.Json.Linq.JToken = Newtonsoft.Json.Linq.JObject.Parse(jsondataDecoded.ToString)
             Dim T4 As Newtonsoft.Json.Linq.JToken = T2.SelectToken("route")
@@ -781,10 +783,11 @@ Public Module MOD_RoutingTransportation
             If MyString = "" Then Exit Sub
             ' The text is centred on the horizontal middle of the graph's scaled range.
             Dim X As Single = Xo + (MyG.ScaleX * (MyG.Xmax - MyG.Xmin) / 2)
-            Dim MySB As New SolidBrush(Color.FromArgb(235, Color.LightGray))
-            Dim mysize As Drawing.SizeF = g.MeasureString(MyString, MOD_DrawDeepEX2D.MyFontLarge)
-            Yo += mysize.Height
-            MODgraphs.DrawCenterTextAt(g, MyString, MOD_DrawDeepEX2D.MyFontLarge, Brushes.Black, X, Yo, MySB)
+            Using MySB As New SolidBrush(Color.FromArgb(235, Color.LightGray))
+                Dim mysize As Drawing.SizeF = g.MeasureString(MyString, MOD_DrawDeepEX2D.MyFontLarge)
+                Yo += mysize.Height
+                MODgraphs.DrawCenterTextAt(g, MyString, MOD_DrawDeepEX2D.MyFontLarge, Brushes.Black, X, Yo, MySB)
+            End Using
         End Sub
         Public Shared Function ReturnTotalNewAnnualBenefit(ByRef L As List(Of TransportAccessServiceLevel)) As Double
             If L Is Nothing Then
