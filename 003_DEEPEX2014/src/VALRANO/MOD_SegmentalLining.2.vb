@@ -55,7 +55,7 @@ Partial Module MOD_SegmentalLining
                     RefTheta += theta_segment / 2
                     segMain.THETA_REF = RefTheta
                     segMain.THETA = mainG.THETA_DEG
-                    segMain.NAME = "A" & mainSegnum
+                    segMain.NAME = "A" & I
                     segMain.SectionTag = mainG.TAG
                     RefTheta += theta_segment / 2
 
@@ -66,11 +66,11 @@ Partial Module MOD_SegmentalLining
             ''''End counter
 
             Dim segCounterEND As New SegmentalLiningPositioned(True)
-            RefTheta += theta_counter / 2
+            RefTheta += theta_counterEND / 2
             segCounterEND.SectionTag = counterGend.TAG
 
             segCounterEND.THETA_REF = RefTheta
-            segCounterEND.THETA = theta_counter
+            segCounterEND.THETA = theta_counterEND
 
             segCounterEND.NAME = "B2"
             segCounterEND.IsReversed = False
@@ -208,6 +208,7 @@ Partial Module MOD_SegmentalLining
             ' LDxDefault is never negative, so the ring length is LDxDefault × ConvDX rounded to 4
             ' decimals.
             Dim NewTapperTunnbelTemplate As TunnelRingTemplate = GenerateStartRingRectWithOneKeyTwoCountersQuickTapper(SG, D, Tdx, LDxDefault, MyI, TAPERtotalDX, TaperType)
+            If NewTapperTunnbelTemplate Is Nothing Then Return Nothing
 
             ' The first bolt whose diameter matches at RoundDX decimals is used. If none matches,
             ' MyBolt is left unchanged.
@@ -239,7 +240,7 @@ Partial Module MOD_SegmentalLining
             Dim theta_key As Double = keyG.THETA_DEG
             Dim segnum As Integer = 2
             Dim theta_counter As Double = counterG.THETA_DEG
-            Dim theta_counterEND As Double = counterG.THETA_DEG
+            Dim theta_counterEND As Double = counterGend.THETA_DEG
 
             Dim theta_segment As Double = mainG.THETA_DEG
             Dim segsTotal As Double = keyG.THETA_DEG
@@ -435,7 +436,7 @@ Partial Module MOD_SegmentalLining
             Dim theta_key As Double = keyG.THETA_DEG
             Dim segnum As Integer = 2
             Dim theta_counter As Double = counterG.THETA_DEG
-            Dim theta_counterEND As Double = counterG.THETA_DEG
+            Dim theta_counterEND As Double = counterGend.THETA_DEG
 
             Dim theta_segment As Double = mainG.THETA_DEG
             Dim segsTotal As Double = keyG.THETA_DEG
