@@ -49,6 +49,10 @@ Partial Public Module MOD_SegmentalLining
                         RADIUS_TYPE = CType(o.InnerText, Integer)
                     Case "MinOffsetDeg"
                         MinOffsetDeg = CType(o.InnerText, Double)
+                    Case "TaperAngleDeg"
+                        TaperAngleDeg = CType(o.InnerText, Double)
+                    Case "TaperOffsetDX"
+                        TaperOffsetDX = CType(o.InnerText, Double)
                     Case "TaperDirectionFromVertical"
                         TaperDirectionFromVertical = CType(o.InnerText, Double)
                     Case "MinTurnRadius"

@@ -124,6 +124,9 @@ Partial Module MOD_SegmentalLining
 
             v.NAME = Me.NAME
             v.DIR = Me.DIR.Clone
+            v.DIR_EXIT = Me.DIR_EXIT.Clone
+            v.POS_EXIT = Me.POS_EXIT.Clone
+            v.RING_ROTATION_DEG = Me.RING_ROTATION_DEG
             v.POS = Me.POS.Clone
             v.EndRingIndex = Me.EndRingIndex
             v.EndRingTag = Me.EndRingTag
@@ -205,6 +208,7 @@ Partial Module MOD_SegmentalLining
                 Select Case w.LocalName
                     Case "Name" : Me.NAME = w.InnerText
                     Case "TAG" : Me.TAG = w.InnerText
+                    Case "RING_ROTATION_DEG" : Me.RING_ROTATION_DEG = w.InnerText
                     Case "TemplateTag" : Me.TemplateTag = w.InnerText
                     Case "TemplateIndex" : Me.TemplateIndex = w.InnerText
                     Case "EndRingIndex" : Me.EndRingIndex = w.InnerText
@@ -354,6 +358,8 @@ Partial Module MOD_SegmentalLining
             w.WriteElementString("T", Me.T)
             w.WriteElementString("RADIUS_TYPE", Me.RADIUS_TYPE)
             w.WriteElementString("IsTapered", Me.IsTapered)
+            w.WriteElementString("TaperAngleDeg", Me.TaperAngleDeg)
+            w.WriteElementString("TaperOffsetDX", Me.TaperOffsetDX)
             w.WriteElementString("MinOffsetDeg", Me.MinOffsetDeg)
             w.WriteElementString("TaperDirectionFromVertical", Me.TaperDirectionFromVertical)
             w.WriteElementString("MinTurnRadius", Me.MinTurnRadius)
