@@ -138,7 +138,7 @@ Partial Module MOD_Seismic
             End If
         End If
 
-        tempECHO = tempECHO & MySpaceS & "* Ax= " & System.Math.Round(tempAlphah, 3) & "g, Az= " & System.Math.Round(tempAlphav, 3) & "g, BetaWall= " & System.Math.Round(BetaWall * 180.0# / System.Math.PI, 1) & "deg, AlphaSurface= " & System.Math.Round(AlphaSurface * System.Math.PI / 180.0#) & "deg" & vbCrLf
+        tempECHO = tempECHO & MySpaceS & "* Ax= " & System.Math.Round(tempAlphah, 3) & "g, Az= " & System.Math.Round(tempAlphav, 3) & "g, BetaWall= " & System.Math.Round(BetaWall * 180.0# / System.Math.PI, 1) & "deg, AlphaSurface= " & System.Math.Round(AlphaSurface * 180.0# / System.Math.PI, 1) & "deg" & vbCrLf
 
         Dim iSoilPrevious As Integer = -1
         Dim isPermeableStr As String
@@ -432,6 +432,13 @@ Partial Module MOD_Seismic
 
         'find total force (trapezoidal model)
         Dim TotalThrustEQ, hB, tempH As Double
+        ' The same height EQ_DistributeTrapezoid uses: to the wall bottom node, or to the base
+        ' node when the excavation height is chosen.
+        If ST.EQ_Hexc Then
+            tempH = MyW.RES.EL(tempIsurface) - MyW.RES.EL(tempIbottom)
+        Else
+            tempH = MyW.RES.EL(tempIsurface) - MyW.RES.EL(MyW.Nd)
+        End If
 
         ' With tempIbottom = 0 the loop does not run and the total stays 0.
         For i = 0 To tempIbottom - 1
