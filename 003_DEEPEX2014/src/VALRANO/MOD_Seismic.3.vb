@@ -98,13 +98,13 @@ Partial Module MOD_Seismic
         EQ_K = EQ_ax / (1 - EQ_az)
 
 
+        ' Vertical default; each loaded node then takes its own angle from R.an(I).
+        EQ_betaWALL = (Math.PI / 2)
+
         tempECHO = tempECHO & vbCrLf & MySpaceS & "* " & tStr & vbCrLf
         tempECHO = tempECHO & MySpaceS & "* " & StrN & vbCrLf
         tempECHO = tempECHO & MySpaceS & "* Ax= " & Math.Round(EQ_ax, 3) & "g, Az= " & Math.Round(EQ_az, 3) & "g" &
                    ", BetaWall= " & Math.Round(EQ_betaWALL * 180 / Math.PI, 1) & "deg, AlphaSurface= " & Math.Round(AlphaSurface * 180.0 / Math.PI) & "deg" & vbCrLf
-
-        ' Vertical default; each loaded node then takes its own angle from R.an(I).
-        EQ_betaWALL = (Math.PI / 2)
 
 
         'ADD SOIL UP
@@ -238,8 +238,9 @@ Partial Module MOD_Seismic
 
 
         ' This overwrites EQ_i and EQ_j with the redistributed shape. N may be the rock-truncated
-        ' bottom. nEXC is still 0 at this point. SoilThickness is passed ByRef and receives the H
+        ' bottom. nEXC is the full line bottom. SoilThickness is passed ByRef and receives the H
         ' used inside.
+        nEXC = UpperLimitBase
         EQ_DistributeTrapezoidRTline(ST, R, iSUR, SoilThickness, EQ_FEQK, N, nEXC, tempECHO, MySpaceS, EQ_i, EQ_j, MyI, OptRecordXML, MyXML)
 
 
@@ -326,13 +327,13 @@ Partial Module MOD_Seismic
                 '************************************************************************************
 
                 tIsur = iSUR
-                H = R.yp(tIsur) - R.yp(N)
+                H = R.yp(tIsur) - R.yp(nBase)
                 'Default option
                 EQSURCHARGE = (2 * FEQ / H)
                 EQBOTTOM = 0.6 * EQSURCHARGE / H
 
                 tempECHO = tempECHO & MySpaceS & "*     Soil seismic surcharge at surface EQK.top= 1.6 x Feqk x / H = 2 x " & Math.Round(FEQ, 3) & "/" & Math.Round(H, 3) & " = " & Math.Round(EQSURCHARGE * 0.8, 3) & MyI.UnitS & vbCrLf
-                tempECHO = tempECHO & MySpaceS & "*     Soil seismic surcharge at bottom EQK.bot= 0.4 x Feqk x / H = 2 x " & Math.Round(FEQ, 3) & "/" & Math.Round(H, 3) & " = " & Math.Round(EQBOTTOM * 0.8, 3) & MyI.UnitS & vbCrLf
+                tempECHO = tempECHO & MySpaceS & "*     Soil seismic surcharge at bottom EQK.bot= 0.4 x Feqk x / H = 0.4 x " & Math.Round(FEQ, 3) & "/" & Math.Round(H, 3) & " = " & Math.Round(0.4 * FEQ / H, 3) & MyI.UnitS & vbCrLf
 
 
                 If (OptRecordXML = True) Then
@@ -350,7 +351,7 @@ Partial Module MOD_Seismic
                 ' There is no layer above the surface node for side i and none below the bottom
                 ' node for side j, matching how the thrust was integrated.
                 EQ_I(iSUR) = 0
-                EQ_J(N) = 0
+                EQ_J(nBase) = 0
 
             Else
                 '*****************************************************************************
