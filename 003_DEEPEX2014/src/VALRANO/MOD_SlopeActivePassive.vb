@@ -93,7 +93,7 @@ Partial Module MOD_SlopeActivePassive
             ' The loop includes MAXwalls, so Staging must have an entry at that index.
             For Cnt As Integer = 0 To MAXwalls
                 If DS.Staging(Cnt).S(MyN).AnyWallIsActive Then
-                    If x > Math.Round(DS.Staging(Cnt).S(MyN).SurfaceL(DS.Staging(Cnt).S(MyN).SurfaceL.GetUpperBound(0)).X, 4) And x < Math.Round(DS.Staging(Cnt).S(MyN).SurfaceR(0).X, 4) Then Return Cnt
+                    If MyNewX > Math.Round(DS.Staging(Cnt).S(MyN).SurfaceL(DS.Staging(Cnt).S(MyN).SurfaceL.GetUpperBound(0)).X, 4) And MyNewX < Math.Round(DS.Staging(Cnt).S(MyN).SurfaceR(0).X, 4) Then Return Cnt
                 End If
             Next
             Return -1
