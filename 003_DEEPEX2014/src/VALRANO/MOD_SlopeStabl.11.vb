@@ -112,7 +112,7 @@ Partial Module MOD_SlopeStabl
 
                 ' Show a more forceful warning
                 Dim result As MsgBoxResult = MsgBox(Message,
-                                               MsgBoxStyle.Critical + MsgBoxStyle.YesNo + MsgBoxStyle.Question,
+                                               MsgBoxStyle.Critical + MsgBoxStyle.YesNo,
                                                MyProgName + ": Weak Layer Analysis Recommendations")
 
                 Return (result = MsgBoxResult.Yes)
@@ -567,8 +567,11 @@ Partial Module MOD_SlopeStabl
                         Dim randomOffset As Double = (Rnd() - 0.5) * variation
 
                         ' Ensure monotonic behavior
-                        If x < nP AndAlso ys(x) + randomOffset > ys(x + 1) Then
-                            randomOffset = Math.Min(randomOffset, ys(x + 1) - ys(x) - 0.5)
+                        If x < nP Then
+                            Dim nextY As Double = targetDepth + (CDbl(x + 1 - endSoftLayerIdx) / CDbl(rightIdx)) * (yt2 - targetDepth)
+                            If ys(x) + randomOffset > nextY Then
+                                randomOffset = Math.Min(randomOffset, nextY - ys(x) - 0.5)
+                            End If
                         End If
                         If x > endSoftLayerIdx AndAlso ys(x) + randomOffset < ys(x - 1) Then
                             ' This keeps the point at least 0.5 above the previous one.
