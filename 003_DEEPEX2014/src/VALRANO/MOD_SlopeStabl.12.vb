@@ -168,10 +168,13 @@ Partial Module MOD_SlopeStabl
                                 TempWEL = Math.Max(TempWEL, DS.Staging(W).S(MyN).WallTopActive)
 
                                 ' The top becomes flat at the highest of the ground beside the
-                                ' wall and the active wall top. aT and Lt were already computed
-                                ' from the ground tops and are not updated here.
+                                ' wall and the active wall top. aT and Lt are reset to match the
+                                ' flat top.
                                 ZT1 = TempWEL
                                 ZT2 = TempWEL
+                                aT = 0
+                                aTdir = 0
+                                Lt = DX
                                 WallIndex = W
                                 Dim WYbase = DS.Staging(W).S(MyN).WallBottomActive
                                 ' The wall counts as intersected when the higher base end is at or
@@ -326,6 +329,7 @@ Partial Module MOD_SlopeStabl
                                         HoekBrownConverter.SetMohrCoulombFromS3(FR1, c1, S3, MyS)
                                     Case 1
                                         c1 = HoekBrownConverter.ReturnShearStrength(MyS, S3)
+                                        c1 = c1 / (tempUserCode.S(0).F_Su)
                                         FR1 = 0
                                 End Select
                             End If
@@ -497,7 +501,7 @@ Partial Module MOD_SlopeStabl
         Public Sub SetSumFx()
             ' SinAn is used as stored and is not derived from an in this class. Left side water
             ' pushes toward +X and right side water toward -X.
-            SUM_FX = Math.Round(FsupX + FEQ_X + QsurX + UbF * SinAn + (UtF + uTwave) * Math.Sin(aT) + ULF - URF, 8)
+            SUM_FX = Math.Round(FsupX + FEQ_X + QsurX + UbF * SinAn - (UtF + uTwave) * Math.Sin(aT) + ULF - URF, 8)
         End Sub
         Public Sub SetSumFxNoSupports()
             SUM_FX = Math.Round(FEQ_X + QsurX + UbF * SinAn - (UtF + uTwave) * Math.Sin(aT) + ULF - URF, 8)
