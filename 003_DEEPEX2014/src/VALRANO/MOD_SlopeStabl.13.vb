@@ -102,7 +102,7 @@ Partial Module MOD_SlopeStabl
                         End If
                     ElseIf z_A > ZTW And z_B > ZTW Then
                         Exit Sub
-                    ElseIf z_B < ZW And z_B < ZW Then
+                    ElseIf z_A < ZW And z_B < ZW Then
                         Exit Sub
                     Else
                         zB = MyS.z(0, MyN)
