@@ -217,8 +217,8 @@ Partial Module MOD_SlopeStabl
             Ahn *= Utemp.A / Utemp.L * 100.0#
             Anm *= Utemp.A / Utemp.L * 100.0#
             MyFy *= Utemp.fc
-            ' Same formula as 5.42A, but with horizontal reinforcement areas.
-            Dim Fnormal = CF * (Ahn + Anm) / 265.0# * (Sh1 * h / Sv1) * MyFy
+            ' Same form as 5.42A, but with horizontal reinforcement areas and s.v / s.h.
+            Dim Fnormal = CF * (Ahn + Anm) / 265.0# * (Sv1 * h / Sh1) * MyFy
             Dim F = UnitConvert(1).F / UnitConvert(MyU - 1).F
             Fnormal *= F
             Return Fnormal
