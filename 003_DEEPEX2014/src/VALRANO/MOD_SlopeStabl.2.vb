@@ -436,7 +436,7 @@ Partial Module MOD_SlopeStabl
 
         ' Since each side already has at least 5 segments, this branch needs S.nX above 10.
         If nX_Left + nX_Right < S.nX Then
-            nX_Left = Int(S.nX / nX_Left)
+            nX_Left = Int(S.nX / 2)
             nX_Right = S.nX - nX_Left
         End If
         step1 = (MyW.X - Xi1) / nX_Left
@@ -471,16 +471,16 @@ Partial Module MOD_SlopeStabl
     End Function
 
     ''' <summary>
-    ''' Returns the first intersection found along SurfaceL or SurfaceR. Segment ends go through
-    ''' CInt, so they are rounded to whole numbers, with halves going to even, before the test.
+    ''' Returns the first intersection found along SurfaceL or SurfaceR. Segment ends are used
+    ''' at their full precision in the test.
     ''' </summary>
     Function SurfaceCircleInter(ByRef LookLeft As Boolean, ByRef ST As Stage, ByRef xc As Double, ByRef yc As Double, ByVal rc As Double, ByRef xi As Double, ByRef yi As Double, ByRef ang As Double) As Boolean
 
         Dim i As Integer
-        Dim expectedNEG As Boolean
+        Dim expectedNEG As Double
         Dim found As Boolean = False
         Dim UBX As Integer, NEGY As Boolean
-        Dim xp As Integer, yp As Integer, xm As Integer, ym As Integer
+        Dim xp As Double, yp As Double, xm As Double, ym As Double
 
 
 
@@ -488,10 +488,10 @@ Partial Module MOD_SlopeStabl
             UBX = ST.SurfaceL.GetUpperBound(0)
             For i = 0 To UBX - 1
                 NEGY = False
-                xp = CInt(ST.SurfaceL(i).X)
-                yp = CInt(ST.SurfaceL(i).Y)
-                xm = CInt(ST.SurfaceL(i + 1).X)
-                ym = CInt(ST.SurfaceL(i + 1).Y)
+                xp = ST.SurfaceL(i).X
+                yp = ST.SurfaceL(i).Y
+                xm = ST.SurfaceL(i + 1).X
+                ym = ST.SurfaceL(i + 1).Y
 
                 NEGY = Circle_InterLine(xp, yp, xm, ym, xc, yc, rc, xi, yi, expectedNEG)
 
@@ -504,10 +504,10 @@ Partial Module MOD_SlopeStabl
             ' If nothing is found and the circle reaches past the outermost surface point, the
             ' ground is extended horizontally 5 × rc at that point's elevation.
             If xc - rc < ST.SurfaceL(0).X Then
-                xp = CInt(ST.SurfaceL(0).X - 5 * rc)
-                yp = CInt(ST.SurfaceL(0).Y)
-                xm = CInt(ST.SurfaceL(0).X)
-                ym = CInt(ST.SurfaceL(0).Y)
+                xp = ST.SurfaceL(0).X - 5 * rc
+                yp = ST.SurfaceL(0).Y
+                xm = ST.SurfaceL(0).X
+                ym = ST.SurfaceL(0).Y
                 NEGY = Circle_InterLine(xp, yp, xm, ym, xc, yc, rc, xi, yi, expectedNEG)
                 If NEGY Then
                     found = True
@@ -518,10 +518,10 @@ Partial Module MOD_SlopeStabl
             UBX = ST.SurfaceR.GetUpperBound(0)
             For i = 0 To UBX - 1
                 NEGY = False
-                xp = CInt(ST.SurfaceR(i).X)
-                yp = CInt(ST.SurfaceR(i).Y)
-                xm = CInt(ST.SurfaceR(i + 1).X)
-                ym = CInt(ST.SurfaceR(i + 1).Y)
+                xp = ST.SurfaceR(i).X
+                yp = ST.SurfaceR(i).Y
+                xm = ST.SurfaceR(i + 1).X
+                ym = ST.SurfaceR(i + 1).Y
                 NEGY = Circle_InterLine(xp, yp, xm, ym, xc, yc, rc, xi, yi, expectedNEG)
 
 
@@ -532,10 +532,10 @@ Partial Module MOD_SlopeStabl
                 End If
             Next i
             If xc + rc > ST.SurfaceR(UBX).X Then
-                xp = CInt(ST.SurfaceR(UBX).X + 5 * rc)
-                yp = CInt(ST.SurfaceR(UBX).Y)
-                xm = CInt(ST.SurfaceR(UBX).X)
-                ym = CInt(ST.SurfaceR(UBX).Y)
+                xp = ST.SurfaceR(UBX).X + 5 * rc
+                yp = ST.SurfaceR(UBX).Y
+                xm = ST.SurfaceR(UBX).X
+                ym = ST.SurfaceR(UBX).Y
                 NEGY = Circle_InterLine(xp, yp, xm, ym, xc, yc, rc, xi, yi, expectedNEG)
                 If NEGY Then
                     found = True
