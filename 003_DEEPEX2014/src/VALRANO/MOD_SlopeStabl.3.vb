@@ -76,7 +76,7 @@ Partial Module MOD_SlopeStabl
                 ' An end at or above the ground then gets no wedge on that side.
                 If P1Y >= YgroundL Then BeginSurface = False
                 If P2Y >= YgroundR Then EndSurface = False
-                If P1X < Xwedge And Xwedge < P2X Then
+                If (Not BeginSurface) And (Not EndSurface) Then
                 ElseIf DR_Side <= 0 Then
                     If BeginSurface And EndSurface Then
                         P1X = Xwedge : P1Y = Ywedge : BeginSurface = False
@@ -258,7 +258,13 @@ Partial Module MOD_SlopeStabl
         NP = 0
         BeginSurface = True
         ' After a right-to-left scan the indices are swapped so the segment loop runs forward.
-        If ic > ir Then SwapValues(ic, ir)
+        If ic > ir Then
+            SwapValues(ic, ir)
+            ' As after a forward scan, ic is then the first buried point and ir the point above
+            ' ground just after the buried run, if any, so both ends are cut at the ground.
+            If Test(ic) < 0 Then ic = ic + 1
+            If ir < Test.GetUpperBound(0) Then ir = ir + 1
+        End If
         DeltS = SS.DX : i2 = -1 : i1 = 0
         ' When the first kept point is buried, the segment before it is extended back to its
         ' ground crossing to form the start.
@@ -278,8 +284,8 @@ Partial Module MOD_SlopeStabl
                     ReDim xs(0 To i2) : ReDim ys(0 To i2)
                     xs(0) = NewXl : ys(0) = NewYl
                     For ip = 1 To NptsWall - 1
-                        xs(ip) = CS.PT(i).X + (CS.PT(i + 1).X - NewXl) * (ip - i1) / (i2 - i1)
-                        ys(ip) = CS.PT(i).Y + (CS.PT(i + 1).Y - NewYl) * (ip - i1) / (i2 - i1)
+                        xs(ip) = NewXl + (CS.PT(i + 1).X - NewXl) * ip / NptsWall
+                        ys(ip) = NewYl + (CS.PT(i + 1).Y - NewYl) * ip / NptsWall
                     Next ip
                     xs(i2) = CS.PT(i + 1).X : ys(i2) = CS.PT(i + 1).Y
                     i1 = i2
