@@ -155,9 +155,11 @@ Partial Module MOD_SlopeStabl
                         Case 4
                             ' Types 4 and 5 always take Fx whatever SUP_Type is, and they keep a
                             ' positive sign.
+                            ANGz = DS.Supports(i).Angle * (PI / 180)
                             SupportFORCE = DS.Supports(i).Fx(MyN) / DS.Supports(i).S
                             S.Slices(iC).Force_GenerateNormalNailForcesToSlices(SupportFORCE, ANGz, DR_Side)
                         Case 5
+                            ANGz = DS.Supports(i).Angle * (PI / 180)
                             SupportFORCE = DS.Supports(i).Fx(MyN) / DS.Supports(i).S
                             S.Slices(iC).Force_GenerateNormalNailForcesToSlices(SupportFORCE, ANGz, DR_Side)
 
@@ -301,7 +303,7 @@ Partial Module MOD_SlopeStabl
                 Next
 
             Catch ex As Exception
-
+                Throw
             End Try
 
         End Sub
@@ -396,7 +398,7 @@ Partial Module MOD_SlopeStabl
 
                 Next
             Catch ex As Exception
-
+                Throw
             End Try
 
         End Sub
@@ -493,7 +495,7 @@ Partial Module MOD_SlopeStabl
 
                 Next
             Catch ex As Exception
-
+                Throw
             End Try
 
         End Sub
