@@ -236,7 +236,7 @@ Partial Module MOD_SlopeStabl
             Dim xGRID() As Double
             Dim zGRID() As Double
 
-            If S1.Count = 0 Then Exit Function
+            If S1.Count = 0 Then Return True
 
             Dim ZMAX As Double
             Dim ZMIN As Double
@@ -356,7 +356,7 @@ Partial Module MOD_SlopeStabl
 
             End Try
 
-            Return Nothing
+            Return datcount < 1
 
 
         End Function
@@ -688,7 +688,7 @@ hell:
                                     ' The shear direction is the nail angle turned a quarter turn
                                     ' toward the sliding side.
                                     Ang2 = Ang + DR_Side * Math.PI / 2.0
-                                    RESM = ReinforceF * Math.Cos(Ang2) * (SLP.X - SUB_Xi)
+                                    RESM = ShearF * Math.Cos(Ang2) * (SLP.X - SUB_Xi)
                                     Bishop_PlaceSoilNailFxFyMXY += Math.Abs(RESM)
                                 End If
                             End If
