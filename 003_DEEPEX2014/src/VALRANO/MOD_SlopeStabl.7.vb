@@ -74,8 +74,10 @@ Partial Module MOD_SlopeStabl
                         'repeated x-coordinate
                         Dim nextxi As Integer = i + 1
                         For k As Integer = i + 1 To iRML
-                            If Math.Round(DS.Staging(j).RT_Wal.x(i), 6) <> Math.Round(DS.Staging(j).RT_Wal.x(i + 1), 6) Then
+                            If Math.Round(DS.Staging(j).RT_Wal.x(i), 6) = Math.Round(DS.Staging(j).RT_Wal.x(k), 6) Then
                                 nextxi = k
+                            Else
+                                Exit For
                             End If
                         Next
                         Dim tempP1 As New Dpoint
@@ -309,7 +311,7 @@ Regen:
 
                 If DR_Side <> Doms Then
                     iLoop += 1
-                    If iLoop < 1 Then
+                    If iLoop <= 1 Then
                         GoTo Regen
                     End If
                 End If
