@@ -133,12 +133,12 @@ Partial Module MOD_SlopeStabl
                         End If
                     Else
                         ' With the far end to the left, the head must lie within L0..L2; a head
-                        ' exactly at L2 with the far end at or past L0 is excluded.
+                        ' with the far free-length end at or past L0 lies inside and is excluded.
                         If SP.X > L2 Then
                             n = 0
                             Mresist_Support = 0
                             Exit Function
-                        ElseIf SP.X >= L2 And SP.X - SP.Lfree * Math.Cos(SP.Angle * Math.PI / 180) >= L0 Then
+                        ElseIf SP.X <= L2 And SP.X - SP.Lfree * Math.Cos(SP.Angle * Math.PI / 180) >= L0 Then
                             n = 0
                             Mresist_Support = 0
                             Exit Function
@@ -176,7 +176,7 @@ Partial Module MOD_SlopeStabl
                         End If
                         stri = 1
                     Else
-                        If SP.X >= L2 And SP.X - SP.Lfree * Math.Cos(SP.Angle * Math.PI / 180) >= L0 Then
+                        If SP.X <= L2 And SP.X - SP.Lfree * Math.Cos(SP.Angle * Math.PI / 180) >= L0 Then
                             n = 0
                             Mresist_Support = 0
                             Exit Function
@@ -208,7 +208,7 @@ Partial Module MOD_SlopeStabl
                             n = 0
                             Mresist_Support = 0
                             Exit Function
-                        ElseIf SP.X >= L2 And SP.X - SP.Lfree * Math.Cos(SP.Angle * Math.PI / 180) >= L0 Then
+                        ElseIf SP.X <= L2 And SP.X - SP.Lfree * Math.Cos(SP.Angle * Math.PI / 180) >= L0 Then
                             n = 0
                             Mresist_Support = 0
                             Exit Function
@@ -420,7 +420,7 @@ DoneTieeff:
             Dim h As Int32
 
             ' Base segments are tested in slice order and the first hit wins.
-            For h = 0 To i2 - 1
+            For h = 0 To i2
 
                 BoolIntersect = LineSegmentsIntesect(S.Slices(h).Xs1,
                                                      S.Slices(h).Zs1, S.Slices(h).Xs2, S.Slices(h).Zs2,
