@@ -103,8 +103,8 @@ Partial Module MOD_SlopeStabl
                 For i As Integer = 0 To numSurfaces - 1
                     Try
                         ' Create systematic spread across XLmin to XLmax and XRmin to XRmax
-                        Dim leftPosition = CDbl(i) / CDbl(numSurfaces - 1) ' 0 to 1
-                        Dim rightPosition = CDbl(numSurfaces - 1 - i) / CDbl(numSurfaces - 1) ' 1 to 0 (inverse)
+                        Dim leftPosition = If(numSurfaces > 1, CDbl(i) / CDbl(numSurfaces - 1), 0.5) ' 0 to 1
+                        Dim rightPosition = If(numSurfaces > 1, CDbl(numSurfaces - 1 - i) / CDbl(numSurfaces - 1), 0.5) ' 1 to 0 (inverse)
 
                         ' Add some randomness to avoid perfect grid pattern
                         Dim leftRandomness = (Rnd() - 0.5) * (SL.AUTO_XLmax - SL.AUTO_XLmin) * 0.1
@@ -581,7 +581,13 @@ Partial Module MOD_SlopeStabl
                         ' Caps the rise to the limit angle over the same dX. At 70 deg, tan is
                         ' about 2.747, so dX 1.2 gives dY about 3.30. Later segments are measured
                         ' from this new Y.
-                        surface.PT(i).Y = surface.PT(i - 1).Y + (dX * adjustedSlope)
+                        ' On the left side the ground-snapped exit point keeps its Y, and the
+                        ' point before it is moved instead.
+                        If DR_Side <= 0 AndAlso i = NPT Then
+                            surface.PT(i - 1).Y = surface.PT(i).Y - (dX * adjustedSlope)
+                        Else
+                            surface.PT(i).Y = surface.PT(i - 1).Y + (dX * adjustedSlope)
+                        End If
                         Debug.WriteLine("Layer 4: Fixed steep upward slope at point " & i.ToString)
                     ElseIf slopeDegrees < minNegativeAngle Then
                         ' tan(-82 deg) is about -7.115, so the steepest allowed drop over dX 1.2
