@@ -830,7 +830,7 @@ Partial Module MOD_SoilCodes
 
                 Dim Nst As Integer = DS.GetNumberOfStages()
                 DS.Crack_AllowWidth_LongTerm = ConcreteCodes(GC.CodeIndex_SupportALL_CONC).Crack_AllowWidth_LongTerm
-                DS.Crack_AllowWidth_ShortTerm = ConcreteCodes(GC.CodeIndex_SupportALL_CONC).Crack_AllowWidth_LongTerm
+                DS.Crack_AllowWidth_ShortTerm = ConcreteCodes(GC.CodeIndex_SupportALL_CONC).Crack_AllowWidth_ShortTerm
                 ' The loop runs to GetNumberOfStages() inclusive, so each Staging S array must
                 ' hold that many plus one entries. An exception ends the loop, but SizeStandard
                 ' and SetOtherCodeSettings below still run.
