@@ -485,6 +485,7 @@ Partial Module MOD_StageClass
                 ST = ST + Part.Length + 2
                 Dim UC(), use() As Boolean
                 ReDim UC(I), use(I)
+                S.MultCode.Clear()
                 ' Each code index is one line, and the same text fills both UC(J) and use(J).
                 For J = 0 To I Step 1
                     Part = GetTextToChar(e, ST, usel, vbCrLf, True)
@@ -494,6 +495,7 @@ Partial Module MOD_StageClass
                     NWmult.UserCodeIndex = J
                     NWmult.UseCode = UC(J)
                     NWmult.CodesIsIncluded = use(J)
+                    S.MultCode.Add(NWmult)
                     ST = ST + Part.Length + 2
                 Next J
                 If I = 0 And (S.UseMultipleCodes = True) Then
