@@ -192,8 +192,8 @@ Partial Module MOD_SteelBeamCalculator
                 V_PlRD_Z = EC7_Shear_VplRD(AvY, FNoLocalBuckling, C, MyI, MyCalc, "z")
 
                 'Utilization of capacity
-                Dim RatV_Y = L.Vx / V_PlRD_Y
-                Dim RatV_Z = L.Vy / V_PlRD_Z
+                Dim RatV_Y = Math.Abs(L.Vx) / V_PlRD_Y
+                Dim RatV_Z = Math.Abs(L.Vy) / V_PlRD_Z
 
                 MyCalc.Add_TwoParameterFractionExtended("Shear capacity stress check RAT", "vy", "V", "y.ed", "", "V", "yRD", "", CStr(Math.Round(RatV_Y, 3)), " ")
                 MyCalc.Add_TwoParameterFractionExtended("Shear capacity stress check RAT", "vz", "V", "z.ed", "", "V", "zRD", "", CStr(Math.Round(RatV_Z, 3)), " ")
@@ -426,8 +426,7 @@ Partial Module MOD_SteelBeamCalculator
 
 
                         ' ReductionFactor starts at 1 before this call. When method 2 runs alone,
-                        ' the factor enters the combined checks without ever passing through this
-                        ' routine.
+                        ' it calls this routine itself before its combined checks.
                         MbRD = EC7_LateralTorsionalBucklign_MbRd(S, FOriginal, B, Classes, MyI, C.GammaM1, ReductionFactor, MyCalc)
 
 
@@ -460,6 +459,8 @@ Partial Module MOD_SteelBeamCalculator
                     If C.InteractionMethod = 2 Or C.InteractionMethod = 0 Then
 
                         MyCalc.Add_SimpleText("EC3 annex considers interaction method 2 factors:")
+
+                        If C.InteractionMethod = 2 Then MbRD = EC7_LateralTorsionalBucklign_MbRd(S, FOriginal, B, Classes, MyI, C.GammaM1, ReductionFactor, MyCalc)
 
 
                         If S.Type = 0 Or S.Type = 3 Then
