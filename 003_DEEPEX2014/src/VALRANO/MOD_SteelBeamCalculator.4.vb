@@ -219,6 +219,7 @@ L0:
             MxDES = (1.0 - Math.Abs(Ned) / Nrk - Math.Abs(MzEd + DMzED) / MzRK) * MyRK
             MxDES = Math.Max(MxDES, 0.0)
             MyDES = (1.0 - Math.Abs(Ned) / Nrk - Math.Abs(MyED + DMyED) / MyRK) * MzRK
+            MyDES = Math.Max(MyDES, 0.0)
             FCAPdes = (1.0 - Math.Abs(MyED + DMyED) / MyRK - Math.Abs(MzEd + DMzED) / MzRK) * Nrk
             FCAPdes = Math.Max(FCAPdes, 0.0)
             Dim OutEq(2) As String
