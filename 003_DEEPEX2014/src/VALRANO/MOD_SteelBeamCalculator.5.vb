@@ -44,25 +44,25 @@ Partial Module MOD_SteelBeamCalculator
 
                 Text = "Classify section flange for compression, Table B4.1"
                 MyCalc.Add("<row><c><x v='" & Text & "'/></c></row>")
-                ' On the welded path Kc is never recomputed, so the flexure limit for welded
+                ' On the rolled path Kc is never recomputed, so the flexure limit for rolled
                 ' sections uses Kc = 1.0.
                 Dim Kc As Double = 1.0
-                If MyS.IsWelded Then
-                    lambdar = 0.64 * (MyS.E / MyS.Fy) ^ 0.5
-                    MyCalc.Add("<row><c><x v='" & GREEK_Lamda & "'/><s v='r'/><x v='= 0.64 '/></c><f v='1'><n><x v='E'/><s v='steel'/></n><d><x v='f'/><s v='y'/></d></f><c><x v=' = " & Math.Round(lambdar, 3) & " welded-built I'/></c></row>")
+                If Not MyS.IsWelded Then
+                    lambdar = 0.56 * (MyS.E / MyS.Fy) ^ 0.5
+                    MyCalc.Add("<row><c><x v='" & GREEK_Lamda & "'/><s v='r'/><x v='= 0.56 '/></c><f v='1'><n><x v='E'/><s v='steel'/></n><d><x v='f'/><s v='y'/></d></f><c><x v=' = " & Math.Round(lambdar, 3) & " rolled I'/></c></row>")
                 Else
                     ' Kc is computed from the clear web height D - 2 tf and clamped to 0.35..0.76.
                     ' Example: D = 400, tf = 10, tw = 8 gives h/tw = 47.5, sqrt = 6.892 and Kc =
-                    ' 0.580. With E/Fy = 800, lambdar = 0.56 * sqrt(464) = 12.06.
+                    ' 0.580. With E/Fy = 800, lambdar = 0.64 * sqrt(464) = 13.79.
                     Kc = 4 / Math.Sqrt((MyS.D - 2 * MyS.tf) / MyS.tw)
                     Kc = Math.Max(Kc, 0.35)
                     ' A stocky web pushes Kc over the cap. Example: h/tw = 16 gives 4 / 4 = 1.0,
                     ' which is held to 0.76.
                     Kc = Math.Min(Kc, 0.76)
 
-                    lambdar = 0.56 * (Kc * MyS.E / MyS.Fy) ^ 0.5
+                    lambdar = 0.64 * (Kc * MyS.E / MyS.Fy) ^ 0.5
                     MyCalc.Add("<row><c><x v='Kc= " & Math.Round(Kc, 3) & "'/></c></row>")
-                    MyCalc.Add("<row><c><x v='" & GREEK_Lamda & "'/><s v='r'/><x v='= 0.56 '/></c><f v='1'><n><x v='Kc E'/><s v='steel'/></n><d><x v='f'/><s v='y'/></d></f><c><x v=' = " & Math.Round(lambdar, 3) & "'/></c></row>")
+                    MyCalc.Add("<row><c><x v='" & GREEK_Lamda & "'/><s v='r'/><x v='= 0.64 '/></c><f v='1'><n><x v='Kc E'/><s v='steel'/></n><d><x v='f'/><s v='y'/></d></f><c><x v=' = " & Math.Round(lambdar, 3) & " welded-built I'/></c></row>")
                 End If
 
                 ' Compression has only two outcomes. A nonslender element is stored as Noncompact
@@ -81,7 +81,7 @@ Partial Module MOD_SteelBeamCalculator
                 MyCalc.Add("<row><c><x v='" & Text & "'/></c></row>")
 
                 ' Example: E/Fy = 800 gives sqrt = 28.28 and lambdap = 10.75. lambdaT is 28.28 for
-                ' rolled shapes and 0.95 * 28.28 = 26.87 for welded ones.
+                ' rolled shapes and 0.95 * sqrt(Kc E/Fy) for welded ones (20.46 with Kc = 0.58).
                 lambdap = 0.38 * (MyS.E / MyS.Fy) ^ 0.5
                 Dim Kc2 As Double = 1.0
                 If MyS.IsWelded Then
@@ -272,7 +272,7 @@ Partial Module MOD_SteelBeamCalculator
                     lambda = (MyS.bf - 2.0 * MyS.tP) / MyS.tP
                     lambdap = 1.12 * Math.Sqrt(MyS.E / MyS.Fy)
                     lambdar = 1.4 * Math.Sqrt(MyS.E / MyS.Fy)
-                    Text = "Examine ratio " & GREEK_Lamda & "= (Bf-2 tp)/ tp = " & Math.Round(MyS.D, 3) & "/(" & Math.Round(MyS.tP, 3) & ")= " & Math.Round(lambda, 3)
+                    Text = "Examine ratio " & GREEK_Lamda & "= (Bf-2 tp)/ tp = " & Math.Round(MyS.bf - 2.0 * MyS.tP, 3) & "/(" & Math.Round(MyS.tP, 3) & ")= " & Math.Round(lambda, 3)
                     MyCalc.Add("<row><c><x v='" & Text & "'/></c></row>")
                     Text = GREEK_Lamda & "p= 1.12 (E/Fy)^0.5 =  " & Math.Round(lambdap, 3)
                     MyCalc.Add("<row><c><x v='" & Text & "'/></c></row>")
@@ -284,7 +284,7 @@ Partial Module MOD_SteelBeamCalculator
                     lambda = (MyS.bf - 2.0 * MyS.tP) / MyS.tP
                     lambdap = 2.26 * Math.Sqrt(MyS.E / MyS.Fy)
                     lambdar = 3.0 * Math.Sqrt(MyS.E / MyS.Fy)
-                    Text = "Examine ratio " & GREEK_Lamda & "= (Bf-2 tp)/ tp = " & Math.Round(MyS.D, 3) & "/(" & Math.Round(MyS.tP, 3) & ")= " & Math.Round(lambda, 3)
+                    Text = "Examine ratio " & GREEK_Lamda & "= (Bf-2 tp)/ tp = " & Math.Round(MyS.bf - 2.0 * MyS.tP, 3) & "/(" & Math.Round(MyS.tP, 3) & ")= " & Math.Round(lambda, 3)
                     MyCalc.Add("<row><c><x v='" & Text & "'/></c></row>")
                     Text = GREEK_Lamda & "p= 2.26 (E/Fy)^0.5 =  " & Math.Round(lambdap, 3)
                     MyCalc.Add("<row><c><x v='" & Text & "'/></c></row>")
@@ -328,6 +328,7 @@ Partial Module MOD_SteelBeamCalculator
                     ' The web ratio uses D in place of bf. Example: D = 300, tP = 10 gives 28.
                     lambda = (MyS.D - 2.0 * MyS.tP) / MyS.tP
                     Text = "Examine ratio " & GREEK_Lamda & "= (D-2 tp)/ tp = " & Math.Round(MyS.D, 3) & "/(" & Math.Round(MyS.tP, 3) & ")= " & Math.Round(lambda, 3)
+                    MyCalc.Add("<row><c><x v='" & Text & "'/></c></row>")
                     lambdap = 2.42 * Math.Sqrt(MyS.E / MyS.Fy)
                     lambdar = 5.7 * Math.Sqrt(MyS.E / MyS.Fy)
                     Text = GREEK_Lamda & "p= 2.42 (E/Fy)^0.5 =  " & Math.Round(lambdap, 3)
@@ -348,9 +349,9 @@ Partial Module MOD_SteelBeamCalculator
                     MyCalc.Add("<row><c><x v='" & Text & "'/></c></row>")
                 End If
 
-                ' Web compression is judged against the flexure lambdar set just above (5.7
-                ' sqrt(E/Fy)), and the same lambda is then used for the flexure check.
-                If lambda <= lambdar Then
+                ' Web compression is judged against the wall limit in uniform compression (1.4
+                ' sqrt(E/Fy), or 3.0 sqrt(E/Fy) when composite), and the same lambda is then used for the flexure check.
+                If lambda <= If(MyS.IsComposite, 3.0, 1.4) * Math.Sqrt(MyS.E / MyS.Fy) Then
                     WebIsCompact = SteelBeam.SteelCompact.Noncompact
                     Text = GREEK_Lamda & " smaller than " & GREEK_Lamda & "r web HSS in compression classified as nonslender, " & RText
                 Else
