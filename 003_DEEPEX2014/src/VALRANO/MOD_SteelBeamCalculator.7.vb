@@ -205,14 +205,14 @@ Partial Module MOD_SteelBeamCalculator
             Select Case MyS.Type
                 Case 0
                     MyB.VcapXX = (MyS.tw * ((MyS.D - (2 * MyS.tf))) * myRv * Fy)
-                    MyB.VcapYY = 2 * MyS.tf * MyS.bf * myRv * MyS.Fy
+                    MyB.VcapYY = 2 * MyS.tf * MyS.bf * myRv * Fy
                 Case 2
                     ' Two walls of thickness tP resist shear, so both axes get the same value.
                     MyB.VcapXX = (2 * MyS.tP * ((MyS.D - (2 * MyS.tf))) * myRv * Fy)
                     MyB.VcapYY = (2 * MyS.tP * ((MyS.D - (2 * MyS.tf))) * myRv * Fy)
                 Case 3
                     MyB.VcapXX = MyS.tw * ((MyS.D - (2 * MyS.tf))) * myRv * Fy
-                    MyB.VcapYY = 2 * MyS.tf * MyS.bf * myRv * MyS.Fy
+                    MyB.VcapYY = 2 * MyS.tf * MyS.bf * myRv * Fy
                 Case 1
                     ' Half of the pipe wall area. For example, D = 10 and tP = 0.5 give pi (100 -
                     ' 81) / 4 = 14.92, and half of that is 7.46.
