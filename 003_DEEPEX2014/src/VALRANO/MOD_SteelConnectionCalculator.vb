@@ -174,7 +174,7 @@ OVER:
                 EqResult7.StiffenersRequired = -1
             Else
 
-                B = C.Beam.T / C.Beam.tw * (C.Lunbraced * 12.0 / C.Beam.bf)
+                B = C.Beam.T / C.Beam.tw / (C.Lunbraced * 12.0 / C.Beam.bf)
                 ' A restrained flange is limited to a ratio of 2.3 or less, and an unrestrained
                 ' flange to under 1.7. Outside both limits, both results are -1.
                 If C.FlangeRestrained And B <= 2.3 Then
@@ -341,13 +341,13 @@ OVER:
                         VrType = "K1-12"
                     End If
                 End If
-                EqResult9.Equation = CInt("ASD " + VrType)
+                EqResult9.EquationName = "ASD " + VrType
             Catch
                 Vreq = 0.0
                 VrType = "Panel Web Shear Does Not Apply"
             End Try
 
-            EqResult9.Equation = CInt("Panel Web Shear " + VrType)
+            EqResult9.EquationName = "Panel Web Shear " + VrType
             EqResult9.ResistanceProvided = (Vreq) * phi
             Aw = WebShear(C, C.Vy, MyPcomp, MyPtension, MyL)
             Dim StiffeningAngle As Double
@@ -619,7 +619,7 @@ OVER:
                     GoTo OVER
                 End If
 
-                A = E * (C.Beam.tw ^ 3) * (C.Beam.tf) / (C.Beam.T ^ 2) * (1.0 + 0.4 * (((C.Beam.T / C.Beam.tw) / (C.Lunbraced * 12.0 / C.Beam.bf)) ^ 3))
+                A = PHI * E * (C.Beam.tw ^ 3) * (C.Beam.tf) / (C.Beam.T ^ 2) * (1.0 + 0.4 * (((C.Beam.T / C.Beam.tw) / (C.Lunbraced * 12.0 / C.Beam.bf)) ^ 3))
                 EqResult7.ResistanceProvided = A
                 If A < D Then
                     EqResult7.StiffenersRequired = 1
@@ -628,7 +628,7 @@ OVER:
                 EqResult8.StiffenersRequired = -1
                 GoTo OVER
 EQK1_7:
-                A = E * (C.Beam.tw ^ 3) * (C.Beam.tf) / (C.Beam.T ^ 2) * (0.4 * (((C.Beam.T / C.Beam.tw) / (C.Lunbraced * 12.0 / C.Beam.bf)) ^ 3))
+                A = PHI * E * (C.Beam.tw ^ 3) * (C.Beam.tf) / (C.Beam.T ^ 2) * (0.4 * (((C.Beam.T / C.Beam.tw) / (C.Lunbraced * 12.0 / C.Beam.bf)) ^ 3))
                 EqResult8.ResistanceProvided = A
                 If A < D Then
                     EqResult8.StiffenersRequired = 1
