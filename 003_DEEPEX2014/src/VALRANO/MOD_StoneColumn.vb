@@ -66,6 +66,7 @@ Public Module MOD_StoneColumn
             x.J_MODE = J_MODE
             x.J = J
             x.GeosyntheticStrengthMode = GeosyntheticStrengthMode
+            x.GEOTEXTILE_MODE = GEOTEXTILE_MODE
             Return x
         End Function
         Public Shared Function CloneList(ByRef L As List(Of StoneColumn)) As List(Of StoneColumn)
@@ -225,12 +226,14 @@ Public Module MOD_StoneColumn
             L = L * U.L
             z = z * U.L
             D = D * U.L
+            S = S * U.L
             J = J * (U.F / U.L)
             If DoRound Then
                 x = Math.Round(x, U.rL)
                 L = Math.Round(L, U.rL)
                 z = Math.Round(z, U.rL)
                 D = Math.Round(D, U.rL)
+                S = Math.Round(S, U.rL)
                 ' J keeps one more decimal place than rF.
                 J = Math.Round(J, U.rF + 1)
             End If
