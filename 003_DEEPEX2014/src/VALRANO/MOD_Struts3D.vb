@@ -204,10 +204,14 @@ Partial Module MOD_Struts3D
         Public Function ReturnDescription(ByRef P3 As Project3D_Deep) As String
 
             On Error GoTo 1
-            ' Every nonzero type reads HydraulicStruts here, unlike ReturnQuickDescription. An
+            ' Types 2 and 3 read their own lists, and other nonzero types read HydraulicStruts. An
             ' error leaves the result Nothing. Example result: "2x(name)/Fy= 355" followed by the
             ' unit.
-            If Not StrutSectionType = 0 Then
+            If StrutSectionType = 2 Then
+                ReturnDescription = P3.TimberStrutSections(SP_Index).Name
+            ElseIf StrutSectionType = 3 Then
+                ReturnDescription = P3.Slabs(SP_Index).Name
+            ElseIf Not StrutSectionType = 0 Then
                 ReturnDescription = P3.HydraulicStruts(SP_Index).Name
             Else
                 ReturnDescription = P3.Struts(SP_Index).Name
@@ -256,7 +260,7 @@ Partial Module MOD_Struts3D
             If S3 Is Nothing Then Exit Sub
 
             For i = 0 To S3.Count - 1
-                If Not S3(i).StrutSectionType = 0 Then
+                If S3(i).StrutSectionType = 1 Then
 
                     ' Half of the connection length is passed as the border taken off the net
                     ' length. The existing components are replaced, not merged.
