@@ -287,7 +287,7 @@ Partial Module MOD_SubwayAlignment
         ''' </summary>
         Public Function GetElevationWithoutVerticalProfiles(ByRef MyX As Double) As Double
 
-            If Points Is Nothing Then Return 0
+            If Points Is Nothing OrElse Points.Count = 0 Then Return 0
             If Points.Count = 1 Then Return Points(0).Point.Z
 
             If MyX <= Points(0).StationX Then
