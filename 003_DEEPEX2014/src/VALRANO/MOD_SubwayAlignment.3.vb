@@ -169,6 +169,7 @@ Partial Module MOD_SubwayAlignment
             Clone.GENERAL_SHAPE_TYPE = Me.GENERAL_SHAPE_TYPE
             Clone.TYPE_SUPPORT = Me.TYPE_SUPPORT
             Clone.RelationToTunnelingWorks = Me.RelationToTunnelingWorks
+            Clone.WALL_EMBED_TYPE = Me.WALL_EMBED_TYPE
             Clone.WallEmbedUserRock = Me.WallEmbedUserRock
             Clone.SupportElMode = Me.SupportElMode
             ' The clone gets its own lists with the same values, so editing support levels on a
@@ -440,9 +441,9 @@ Partial Module MOD_SubwayAlignment
             ' was.
             MyPath.Widen(Mypen)
             MyDetect.GRP.AddPath(MyPath, True)
-            Mypen.Dispose()
-            MyPath.Dispose()
 L0:
+            Mypen.Dispose()
+            If MyPath IsNot Nothing Then MyPath.Dispose()
         End Sub
 
         ''' <summary>
@@ -483,7 +484,7 @@ L0:
         ''' current culture.
         ''' </summary>
         Public Sub WriteToXML(ByRef w As XmlWriter, ByRef ID As String)
-            w.WriteStartElement("StationTemplate", ID)
+            w.WriteStartElement("StationTemplate")
             w.WriteAttributeString("ID", ID)
             w.WriteElementString("Name", Me.Name)
             w.WriteElementString("Multiplier", Me.Multiplier)
