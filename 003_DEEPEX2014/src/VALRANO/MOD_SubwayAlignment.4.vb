@@ -309,7 +309,7 @@ Partial Module MOD_SubwayAlignment
                                     Current_SubwayAlignment.Points.Add(ptlist1.Clone)
                                 Next
 
-                                For index02 As Int32 = 0 To SuggestedOtherStations.Count - 1
+                                For index02 As Int32 = 0 To SuggestedOtherStations(i01).Count - 1
                                     Dim STCloneTemp As New StationTemplate
                                     STCloneTemp.Depth = depth
                                     ' Station geometry always comes from ST(0) of the station
@@ -366,8 +366,8 @@ endOfforEach:
                 savedALign = FRM_RadiusAnalysis.CalculateAllAnglesCalled(Radius, subwayAlign0)
                 If savedALign IsNot Nothing Then ListOfRadiusCleanAlignment.Add(savedALign.Clone(True))
             Next
-            ' The returned alignments carry the de-duplicated point lists produced above.
-            Return ListOfAlignment
+            ' The returned alignments are the radius-checked copies of the de-duplicated alignments above.
+            Return ListOfRadiusCleanAlignment
         End Function
 
     End Class
