@@ -248,10 +248,9 @@ Partial Module MOD_SubwayAlignment
             Dim KkList As New List(Of Integer)
             Dim idexList As New List(Of Integer)
             Dim robust As Boolean = False
-            ' With no option near the start the search is skipped, Points stays empty and the cost
-            ' block is skipped. Otherwise OppositesidesList must not be empty, since it is indexed
-            ' next.
-            While ClosestStationsToStartNodeSorted.Count > 0
+            ' With no option near the start or near the end the search is skipped, Points stays
+            ' empty and the cost block is skipped.
+            While ClosestStationsToStartNodeSorted.Count > 0 AndAlso OppositesidesList.Count > 0
                 Dim startStation As Integer = ClosestStationsToStartNodeSorted(ixc)(0)
                 Dim endstation As Integer = OppositesidesList(oxc)(0)
                 KkList.Add(startStation)
@@ -328,7 +327,7 @@ Partial Module MOD_SubwayAlignment
                                             found.Add(False)
                                         End If
                                     Next
-                                    For iii = 0 To found.Count - 1
+                                    For iii = found.Count - 1 To 0 Step -1
                                         If found(iii) Then
                                             p3.SubwayLines.Remove(p3.SubwayLines(iii))
                                         End If
