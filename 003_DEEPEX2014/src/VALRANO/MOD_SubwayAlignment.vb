@@ -65,6 +65,7 @@ Partial Module MOD_SubwayAlignment
                                 movingstationlists.Add(Stationnum)
                                 savestationformove(Stations(Stationnum).Clone)
                                 rotatingcenters.Add(Points(selectedpoint + 1).Clone)
+                                passedstations.Add(Stationnum)
                             End If
                         End If
                     End If
@@ -119,7 +120,7 @@ bks3:
                     StartPassFlag = False
                     arch1 = False
                     arch2 = False
-                    arch2 = False
+                    EndPassFlag = False
                     ' Counts the run of consecutive Shape 1 nodes that ends at selectedpoint. A
                     ' Shape 0 node restarts the count at 0, so the parity of the run picks the arc
                     ' below.
@@ -162,6 +163,10 @@ bks2:
                     End Select
                     Dim arclength As Double = 0
                     For i As Integer = 1 To arcpointlist.Count - 1
+                        StartPassFlag = False
+                        EndPassFlag = False
+                        arch1 = False
+                        arch2 = False
                         arclength = arclength + Math.Sqrt((arcpointlist(i).X - arcpointlist(i - 1).X) ^ 2 + (arcpointlist(i).Y - arcpointlist(i - 1).Y) ^ 2)
                         For Each item In Stations(Stationnum).Points
                             If item.Point.X < arcpointlist(i).X Then
