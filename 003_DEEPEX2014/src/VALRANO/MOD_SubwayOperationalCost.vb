@@ -18,7 +18,7 @@ Public Module MOD_SubwayOperationalCost
         Public Shared CounterNextCostProfile As Integer = 0
         Public Shared CounterNextOperationalProfile As Integer = 0
         ''' <summary>
-        ''' Copied by Clone but not written by WriteToXML, so a reloaded holder has 50.
+        ''' Copied by Clone and written by WriteToXML; a file without it reloads as 50.
         ''' </summary>
         Public DesignLifeYears As Double = 50
         Public CostProfileTag As String
@@ -40,10 +40,9 @@ Public Module MOD_SubwayOperationalCost
                 S.OperationalCostProfiles.Add(o.Clone)
             Next
             For Each o In Me.OperationalProfiles
-                ' Operational profiles are added by reference, not cloned, so the copy and the
-                ' source share the same SubwayOperationalProfile objects, and an edit through
-                ' either holder shows up in both.
-                S.OperationalProfiles.Add(o)
+                ' Operational profiles are cloned with their tags, so the copy and the source
+                ' hold separate SubwayOperationalProfile objects.
+                S.OperationalProfiles.Add(o.Clone())
             Next
             S.DesignLifeYears = Me.DesignLifeYears
             For Each o In Me.RidershipCostProfiles
@@ -126,6 +125,7 @@ Public Module MOD_SubwayOperationalCost
             w.WriteElementString("CounterNextCostProfile", CStr(CounterNextCostProfile))
             w.WriteElementString("CounterNextOperationalProfile", CStr(CounterNextOperationalProfile))
             w.WriteElementString("PerformOperationalAnalysis", CStr(PerformOperationalAnalysis))
+            w.WriteElementString("DesignLifeYears", CStr(DesignLifeYears))
             w.WriteElementString("RidershipProfileTag", Me.RidershipProfileTag)
             w.WriteElementString("RailwaySpeedProfileTag", Me.RailwaySpeedProfileTag)
             SubwayOperationalCostProfile.WriteXMLlist(w, Me.OperationalCostProfiles, "List", "OperationalCostProfiles")
@@ -147,6 +147,8 @@ Public Module MOD_SubwayOperationalCost
                         CounterNextOperationalProfile = CInt(w.InnerText)
                     Case "PerformOperationalAnalysis"
                         PerformOperationalAnalysis = CInt(w.InnerText)
+                    Case "DesignLifeYears"
+                        DesignLifeYears = CDbl(w.InnerText)
                     Case "RidershipProfileTag"
                         RidershipProfileTag = w.InnerText()
                     Case "RailwaySpeedProfileTag"
@@ -509,12 +511,15 @@ Public Module MOD_SubwayOperationalCost
             Next
         End Sub
         Public Sub WriteToXML(ByRef w As Xml.XmlWriter, ByRef ID As String, Optional ByRef GENNAME As String = "SubwayOperationalProfile")
-            ' UnitSpeed, AverageSpeedRegular and AverageSpeedExpress are not written, so a loaded
-            ' profile has their field defaults: km/h, 40 and 65.
+            ' A file without UnitSpeed, AverageSpeedRegular or AverageSpeedExpress loads their
+            ' field defaults: km/h, 40 and 65.
             w.WriteStartElement(GENNAME)
             w.WriteAttributeString("ID", ID)
             w.WriteElementString("NAME", Name)
             w.WriteElementString("TAG", TAG)
+            w.WriteElementString("UnitSpeed", CStr(UnitSpeed))
+            w.WriteElementString("AverageSpeedRegular", CStr(AverageSpeedRegular))
+            w.WriteElementString("AverageSpeedExpress", CStr(AverageSpeedExpress))
             w.WriteElementString("PassengersPerVehicle", CStr(PassengersPerVehicle))
             w.WriteElementString("VehiclesPerTrain", CStr(VehiclesPerTrain))
             ' Levels are nested under a list element named "Levels", which ReadXML matches by that
@@ -536,6 +541,12 @@ Public Module MOD_SubwayOperationalCost
                         PassengersPerVehicle = CInt(w.InnerText)
                     Case "VehiclesPerTrain"
                         VehiclesPerTrain = CInt(w.InnerText)
+                    Case "UnitSpeed"
+                        UnitSpeed = CInt(w.InnerText)
+                    Case "AverageSpeedRegular"
+                        AverageSpeedRegular = CDbl(w.InnerText)
+                    Case "AverageSpeedExpress"
+                        AverageSpeedExpress = CDbl(w.InnerText)
                     Case "Levels"
                         SubwayServiceDailyProfile.ReadXMLlist(w.ChildNodes, Me.Levels)
                     Case "TrainsCorrectiveMaintenance"
@@ -561,8 +572,8 @@ Public Module MOD_SubwayOperationalCost
             Dim rv As Double = val
             Select Case Me.UnitSpeed
                 Case UnitSpeedMPH
-                    rv *= 87.66666666666667
-                    If MyU > 1 Then
+                    rv *= 88.0#
+                    If MyU <> 1 Then
                         rv *= 0.3048
                     End If
                 Case UnitSpeedKPH
@@ -1095,7 +1106,8 @@ Public Module MOD_SubwayOperationalCost
             Dim multfactor As Double = 1
 
             Dim ccu As String = cur1
-            ' cur1 is ByRef, so the caller's currency string also receives the " mil." suffix.
+            ' cur1 is ByRef and takes the " mil." suffix while the headers are built; it is
+            ' restored to ccu before returning.
             ' Dividing by 1,000,000 and rounding to two places shows 12,345,678 as 12.35.
             If ReportTypeNumber = 1 Then
                 multfactor = 1000000
@@ -1138,6 +1150,7 @@ Public Module MOD_SubwayOperationalCost
                 _Table(9, c) = CStr(Math.Round(n.OtherOperationalCosts / multfactor, heds))
                 _Table(10, c) = CStr(Math.Round(n.TotalRevenue / multfactor, heds))
             Next
+            cur1 = ccu
             Return _Table
         End Function
         ''' <summary>
@@ -1166,6 +1179,7 @@ Public Module MOD_SubwayOperationalCost
             RV.NoTrainsTotal = Me.NoTrainsTotal
             RV.NoStations = Me.NoStations
             RV.TAG_TO_SUBWAY_ALIGNMENT = Me.TAG_TO_SUBWAY_ALIGNMENT
+            RV.IsExistingLine = Me.IsExistingLine
             ' Each year is cloned, so the copy's Yearly list shares no entries with the source.
             For Each o In Me.Yearly
                 RV.Yearly.Add(o.Clone)
