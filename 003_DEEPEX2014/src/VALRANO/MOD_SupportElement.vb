@@ -308,6 +308,8 @@ Public Module MOD_SupportElement
             xx = MySP.X
             XP1 = CInt(Xo + (xx - xoff) * xm * ScaleX)
             ZP1 = CInt(Yo + (MySP.Z - yoff) * ym * ScaleY)
+            X1f = XP1
+            Z1f = ZP1
 
             ' The far end is reached by going back Lfree along Angle from X, so at 0° with Lfree
             ' 10 the line runs to X − 10.
@@ -421,6 +423,9 @@ Public Module MOD_SupportElement
                 End If
             Catch E As Exception
             End Try
+            MyPen.Dispose()
+            MyBrush.Dispose()
+            ElemTiePath.Dispose()
 
         End Sub
 
@@ -567,6 +572,8 @@ Public Module MOD_SupportElement
 
                 End If
             End If
+            MyPen.Dispose()
+            MyBrush.Dispose()
         End Sub
 
 
@@ -828,7 +835,7 @@ Public Module MOD_SupportElement
                         ' LOff1 follows the horizontal move of the start. For example, moving x
                         ' from 4.0 to 4.5 adds 0.5.
                         LOff1 += (x1() - Old_X)
-                        If retX = True Then
+                        If retX = False Then
                             Dim DummyS As Support = DS.TagManager.ReturnSupportFromTag(DS, ConnectStartItemTag)
                             If Not DummyS Is Nothing Then
                                 ' Dividing by |cos| keeps only the sign of cos, so LOff1 =
@@ -934,7 +941,7 @@ Public Module MOD_SupportElement
                                 EndNode.Z = EndCross.Y
                                 EndNode.X = EndCross.X
                                 Lfree = Math.Sqrt((x1() - x2()) ^ 2 + (z1() - z2()) ^ 2)
-                                LOff2 = Mod_Math.Node_DistancePlan(EndNode, EndCross)
+                                LOff2 = Math.Sqrt((DummyEnd.x1() - x2()) ^ 2 + (DummyEnd.z1() - z2()) ^ 2)
                                 Angle = FindAnglefromX(StartNode, EndNode)
                                 MySupport.Angle = Angle
                             Else
@@ -1264,9 +1271,9 @@ Public Module MOD_SupportElement
                         EndNode.Z = MyS.GetCenterElevation(P.Surfaces3D, P)
                         If Type = SupportElement.Type_Strut Then
                             Dim MyDZ As Double = StartNode.Z - EndNode.Z
-                            Dim MyDX As Double = Math.Round(MyDZ * Math.Sin(Mod_Math.RAD(MySupport.Angle)), 6)
+                            Dim MyDX As Double = If(Math.Round(Math.Sin(Mod_Math.RAD(MySupport.Angle)), 4) = 0, MySupport.Lfree, Math.Round(MyDZ / Math.Sin(Mod_Math.RAD(MySupport.Angle)), 6))
                             MySupport.Lfree = MyDX
-                            If Math.Round(Math.Abs(Mod_Math.RAD(MySupport.Angle)), 4) <> 1.0R Then
+                            If Math.Round(Math.Abs(Math.Sin(Mod_Math.RAD(MySupport.Angle))), 4) <> 1.0R Then
                                 EndNode.X = StartNode.X + MyDX * Math.Cos(Mod_Math.RAD(MySupport.Angle)) * Math.Cos(Mod_Math.RAD(RotationFromX))
                                 EndNode.Y = StartNode.Y + MyDX * Math.Cos(Mod_Math.RAD(MySupport.Angle)) * Math.Sin(Mod_Math.RAD(RotationFromX))
                             End If
@@ -1534,7 +1541,7 @@ Public Module MOD_SupportElement
             If L(2) Is Nothing Then L(2) = New NODE(False)
             L(1).X = L(0).X + Math.Cos(a1) * Lfree * Math.Cos(a2)
             L(1).Y = L(0).Y + Math.Cos(a1) * Lfree * Math.Sin(a2)
-            L(1).Z = L(0).Z - Math.Tan(a1) * Lfree
+            L(1).Z = L(0).Z - Math.Sin(a1) * Lfree
 
             ' For Lfree 10, Lfix 5, Angle 30° and RotationFromX 0, the fixed end lies at start +
             ' (12.99, 0, −7.5).
