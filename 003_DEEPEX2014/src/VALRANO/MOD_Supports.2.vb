@@ -146,8 +146,8 @@ Partial Module MOD_Supports
 
                 Case 10 'geotextiles
                     If bgeo = 0 Then bgeo = Me.S
-                    MyXML.Add_SimpleText("Support uses geogrid" & P3.GeoGrids(Index).Name)
-                    MyXML.Add_SimpleEqual("R", "LTS", (Math.Round(P3.GeoGrids(Index).ULS)), DS.ProjectInfo.UnitWL & " ultimate longterm geotextile strength")
+                    MyXML.Add_SimpleText("Support uses geotextile" & P3.Geotextiles(Index).Name)
+                    MyXML.Add_SimpleEqual("R", "LTS", (Math.Round(P3.Geotextiles(Index).LTS)), DS.ProjectInfo.UnitWL & " ultimate longterm geotextile strength")
                     MyXML.Add_SimpleEqual("b", "width", (Math.Round(bgeo, 3)), DS.ProjectInfo.UnitL & " reinforcement width")
 
                     P = FS * P3.Geotextiles(Index).LTS * bgeo / (RF_C * RF_D * RF_I)
@@ -179,7 +179,7 @@ Partial Module MOD_Supports
             pultimSTR = P / FS
 
             MyXML.Add_FractionSimple("P", "ult.STR", "", "P", "des.STR", "", "", Mod_Math.GREEK_PHI, "des.sup", "", "",
-                                     (Math.Round(P, DS.ProjectInfo.RoundF)),
+                                     (Math.Round(pultimSTR, DS.ProjectInfo.RoundF)),
                                      DS.ProjectInfo.UnitF)
 
             Return P
