@@ -35,7 +35,7 @@ Partial Module MOD_Supports
                     Dim StagePultMAX As Double, StagePultMIN As Double, StageMxMAX As Double, StageMxMIN As Double
                     StageMxMIN = MxULT_MIN
                     StageMxMAX = MxULT_MAX
-                    StagePultMIN = PultMAX
+                    StagePultMIN = PultMIN
                     StagePultMAX = PultMAX
                     PP = StagePultMIN
                     MMx = StageMxMAX
@@ -95,7 +95,12 @@ Partial Module MOD_Supports
                         Else
                             ' PP and MMx come back as the envelope point along the load vector
                             ' (MX, FX).
-                            Call DetermineAllowableAxialAndMomentsFromEnvelopeAndLoadVector(MySLB, PP, MMx, StagePultMAX, StageMxMIN, MX(i), FX(i), True)
+                            Try
+                                Call DetermineAllowableAxialAndMomentsFromEnvelopeAndLoadVector(MySLB, PP, MMx, StagePultMAX, StageMxMIN, MX(i), FX(i), True)
+                            Catch ex As Exception
+                                PP = 0
+                                MMx = 0
+                            End Try
 
                             Try
                                 ' The ratio is load length over capacity length. For example, a
