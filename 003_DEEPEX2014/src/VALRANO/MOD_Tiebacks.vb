@@ -363,8 +363,11 @@ Public Module MOD_Tiebacks
             Xst = (X3 + X2) / 2 - MyStr.Length * 5
             Yst = (Y3 + Y2) / 2 - 6
             g.DrawString(MyStr, MyFont, MyBrush, Xst, Yst)
+            MyFont.Dispose()
 
         End If
+        MyPen.Dispose()
+        MyBrush.Dispose()
     End Sub
     ''' <summary>
     ''' prints tieback length/capacity table 
@@ -520,14 +523,16 @@ Public Module MOD_Tiebacks
 
             ev.Graphics.DrawRectangle(MyPen, X, Y, DX, DY)
             'print main label
+            MyFont.Dispose()
             MyFont = New Font("Times New Roman", 8, FontStyle.Italic)
             ' Text is centred assuming 2.5 pixels per character for labels and 3 for values.
             XSTR = CInt(X + DX / 2 - MyMatr(RUL, 0).Length * 2.5)
             ev.Graphics.DrawString(MyMatr(RUL, 0), MyFont, MyBrush, XSTR, CY + 10)
 
             'print secondary label 
+            MyFont.Dispose()
             MyFont = New Font("Times New Roman", 8, FontStyle.Regular)
-            XSTR = CInt(X + DX / 2 - MyMatr(RUL, 1).Length * 2.5)
+            XSTR = CInt(X + DX / 2 - Len(MyMatr(RUL, 1)) * 2.5)
             ev.Graphics.DrawString(MyMatr(RUL, 1), MyFont, MyBrush, XSTR, CY + 25)
 
             'print this property for each box
@@ -539,6 +544,7 @@ Public Module MOD_Tiebacks
                 XSTR, YSTR + 5)
             Next iTB
         Next RUL
+        MyFont.Dispose()
 
 
         ' Returns the printed height: 40 for the header plus 20 per row counted over MyUB.
@@ -664,12 +670,12 @@ Public Module MOD_Tiebacks
 
         Try
             ' Geotechnical redesign runs only for anchors attached to one wall (WallIndexEnd < 0).
-            If SPS(RED_SP(nSP)).WallIndex >= 0 And SPS(RED_SP(nSP)).WallIndexEnd < 0 Then
+            If SPS(nSP).WallIndex >= 0 And SPS(nSP).WallIndexEnd < 0 Then
                 If Math.Abs(Rmax) > 0 Then
                     Tieback_GEO_Redesign(SPS(nSP), nSP,
-                        TB(SPS(nSP).Index), DS.Staging(SPS(RED_SP(nSP)).WallIndex).S,
+                        TB(SPS(nSP).Index), DS.Staging(SPS(nSP).WallIndex).S,
                         MyB, MyW, MyI, True, MySoils, tempUserCode, DS,
-                        UseCustomLineMode, DS.Staging(SPS(RED_SP(nSP)).WallIndex).Wres, P3)
+                        UseCustomLineMode, DS.Staging(SPS(nSP).WallIndex).Wres, P3)
 
                     ' Copies the new structural capacities to every active stage of every support
                     ' sharing the section.
@@ -683,8 +689,10 @@ Public Module MOD_Tiebacks
                     Next iST
                 End If
             Else
-                SPS(RED_SP(nSP)).PallGEO(iST) = TB(SPS(nSP).Index).Fall
-                SPS(RED_SP(nSP)).PultGEO(iST) = TB(SPS(nSP).Index).Fmax
+                For iST = 0 To NSTG
+                    SPS(nSP).PallGEO(iST) = TB(SPS(nSP).Index).Fall
+                    SPS(nSP).PultGEO(iST) = TB(SPS(nSP).Index).Fmax
+                Next iST
             End If
         Catch ex As Exception
             MsgBox(ex.ToString, , "ERROR")
@@ -1003,12 +1011,13 @@ SKIPRB:
 
                 mTB = Pf
                 mTB = mTB / (FSTB * mCode)
-                ' Restores one step above the failing length. That equals the previous passing
-                ' length only when lengths already sat on the step grid; starting from 13.3, a
-                ' failure at 5 restores 10, not 13.3.
+                ' Restores the last passing length, or one step above the current length when the
+                ' first length tried already fails; starting from 13.3, a failure at 5 restores
+                ' 13.3.
                 If mTB < (SP.Fx(iTB) * myCode) Then
                     SP.Lfix = M1 + M2
-                    Dx = M1 + M2
+                    If M1 < M Then SP.Lfix = M
+                    Dx = SP.Lfix
                     Err = " "
                     Pf = Tieback_CAPG(iTB, SP, ST(iTB), ST(iTB).Water, MyW, MyB,
                         TBmin, MyI.UnitSystem, MySoils, tempUserCode, DS, DS.UseSoilBonds, TB, UseCustomLineMode, False, Err, Wres, P3)
@@ -1016,6 +1025,7 @@ SKIPRB:
                     SP.PultGEO(iTB) = Pf
                     GoTo SOLUT
                 End If
+                M = M1
                 Dx = Int((M1 - M2) / M2) * M2
                 M1 = Dx
             Loop
@@ -1171,7 +1181,7 @@ ENDINST:
             tempECHO = tempECHO & "Initial Asteel= " & Math.Round(TB(iT).Afree, 3) & P3.GeneralInfo.UnitA & vbCrLf
             tempECHO = tempECHO & "Initial number of strands = " & TBmin & vbCrLf
             ' Resizes the shared section in place, so every support pointing at it changes.
-            Tieback_Amin(TB(DS(jDS).Supports(iSC).Index), Math.Abs(Rmax), True, MyI, True, True, DoForceFSTB, FS, DS(jDS).SizeStandard, DS(iDS).MySupportSteelCodeULT)
+            Tieback_Amin(TB(DS(jDS).Supports(iSC).Index), Math.Abs(Rmax), True, MyI, True, True, DoForceFSTB, FS, DS(jDS).SizeStandard, DS(jDS).MySupportSteelCodeULT)
             tempECHO = tempECHO & "Optimized Asteel= " & Math.Round(TB(iT).Afree, 3) & P3.GeneralInfo.UnitA & vbCrLf
             iTB = CInt(TB(iT).Nstrands)
             tempECHO = tempECHO & "Optimized number of strands= " & iTB & vbCrLf
@@ -1527,7 +1537,7 @@ SKIPLOOP2186:
             iRmax = DS(jDS).Supports(iS1).WallIndex
             ' The first enabled multiple code of stage 0 is used to build the temporary code SC
             ' for the governing stage.
-            If DS(iDS).Staging(0).S(0).UseMultipleCodes Then
+            If DS(jDS).Staging(0).S(0).UseMultipleCodes Then
                 For l = 0 To DS(jDS).Staging(0).S(0).MultCode.Count - 1
                     If DS(jDS).Staging(0).S(0).Mult_Codes(l) Then
                         mMultCODE = DS(jDS).Staging(0).S(0).MultCode(l).UserCodeIndex
@@ -1535,7 +1545,7 @@ SKIPLOOP2186:
                     End If
                 Next l
             End If
-            DS(iDS).Return_TempUserCode(iSPmax, mMultCODE, SC)
+            DS(jDS).Return_TempUserCode(iSPmax, mMultCODE, SC)
             Tieback_GEO_Redesign(DS(jDS).Supports(iS1), iSPmax,
                 TB(DS(jDS).Supports(iS1).Index),
                 DS(jDS).Staging(DS(jDS).Supports(iS1).WallIndex).S, MyB,
@@ -1556,7 +1566,7 @@ SKIPLOOP2186:
                     End If
                 Next l
             End If
-            DS(iDS).Supports(RED_SP(iSP)).Lfix = Lfix
+            If LoadFIXlimit > 0 Then DS(iDS).Supports(RED_SP(iSP)).Lfix = Lfix
             mySP = RED_SP(iSP)
             NSTG = DS(iDS).GetNumberOfStages
             For iST = 0 To NSTG
@@ -1729,7 +1739,7 @@ SKIPTHIS:
                     End If
                 Next l
             End If
-            DS.Supports(RED_SP(iSP)).Lfix = Lfix
+            If LoadFIXlimit > 0 Then DS.Supports(RED_SP(iSP)).Lfix = Lfix
             mySP = RED_SP(iSP)
             NSTG = DS.GetNumberOfStages
             For iST = 0 To NSTG
@@ -2459,6 +2469,7 @@ ExitRead:
         E *= P3.GeneralInfo.ConvFY / P3.GeneralInfo.ConvDX ^ 2
         Ixx *= P3.GeneralInfo.ConvDX ^ 4
         Iyy *= P3.GeneralInfo.ConvDX ^ 4
+        J *= P3.GeneralInfo.ConvDX ^ 4
         ' With v 0.25, G = E / 2.5 = 0.4 E.
         G = E / (2 * (1 + v))
 
