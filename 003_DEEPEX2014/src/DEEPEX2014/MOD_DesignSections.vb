@@ -74,7 +74,7 @@ Partial Module MOD_DesignSections
             SZ_BF = 0
         End Try
 
-        qPERMcalculated = qPERMcalculated + SZ_BF
+        qPERMcalculated = qPERMcalculated Or (SZ_BF <> 0.0)
 
         Try
             SZ_FT = Calculate_SZ_Footings_AtPoint(MyN, FT, x, y, z, v, ST, MyW, DS, P3)
@@ -83,7 +83,7 @@ Partial Module MOD_DesignSections
         End Try
 
 
-        qPERMcalculated = qPERMcalculated + SZ_FT
+        qPERMcalculated = qPERMcalculated Or (SZ_FT <> 0.0)
 
         Try
             SZ_LL = Calculate_SZ_LineLoads_AtPoint(MyN, LL, x, y, z, v, ST, DS, qPERMcalculated, tempUserCode.S(0))
