@@ -2310,7 +2310,7 @@ END_RIGHT_WALL1:
                         ElseIf DS.LineLoads(iC).WallIndex = 1 Then
                             RT_SailPF = LoadFactor_LineLoad(i, DS.LineLoads(iC), iC, DS, DS.Staging(1).S(i), MyCodeX, 0, SP_Commands, DrivingSideR(i), MyCodeX.S(0).UseGlobalMultiplierInParatie, MyCodeX.S(0).F_DriveEarth, Stars)
                         End If
-                        SP_Commands = SP_Commands & Stars & Stars & "load step " & WallNames(DS.LineLoads(iC).WallIndex) & " " & DS.LineLoads(iC).Z(i) & " 1 " & DS.LineLoads(iC).Px(i) * RT_SailPF & vbCrLf
+                        SP_Commands = SP_Commands & Stars & Stars & "load step " & WallNames(Math.Max(DS.LineLoads(iC).WallIndex, 0)) & " " & DS.LineLoads(iC).Z(i) & " 1 " & DS.LineLoads(iC).Px(i) * RT_SailPF & vbCrLf
 
                     End If
                 Next
