@@ -1668,6 +1668,8 @@ Public Module MOD_PILE_DEEPFND
 
             CMBstring = "Fshaft= " & Math.Round(CMB, MyI.RoundF) & MyI.UnitF
             g.DrawString(CMBstring, MyFont, Brushes.Black, CInt(x1), CInt(y1))
+            MyPenC.Dispose()
+            MyBrushC.Dispose()
 
         End Sub
         Public Sub DrawShaftCapNoteGEO(ByRef g As Graphics, MyN As Integer, Xo As Integer, Yo As Integer,
@@ -1732,6 +1734,8 @@ Public Module MOD_PILE_DEEPFND
 
             CMBstring = "Fshaft= " & Math.Round(CMB, MyI.RoundF) & MyI.UnitF
             g.DrawString(CMBstring, MyFont, Brushes.Black, CInt(x1), CInt(y1))
+            MyPenC.Dispose()
+            MyBrushC.Dispose()
 
         End Sub
 
@@ -1816,6 +1820,9 @@ ByRef MyFont As Font, ByRef Hres As HelicalPileResults)
             MyPath.AddLine(p6, p5)
             MyPath.CloseFigure()
             g.DrawPath(MyPenC, MyPath)
+            MyPath.Dispose()
+            MyPenC.Dispose()
+            MyBrushC.Dispose()
 
         End Sub
 
