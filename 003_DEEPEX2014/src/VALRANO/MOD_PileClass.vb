@@ -180,6 +180,7 @@ Partial Module MOD_PileClass
                         yC = Yo + (MyPile.Z - Math.Max((MyPile.Lfree + MyPile.Lfix - MyPile.ShaftGrout_Offset), 0) * Math.Sin(MyPile.Angle * Math.PI / 180) - Ymax) * DirY * ScaleY
                     End If
                     g.DrawLine(MyGrouGFX, xC, yC, X2, Y2)
+                    MyGrouGFX.Dispose()
 
                 End If
 
@@ -239,6 +240,7 @@ Partial Module MOD_PileClass
                     MyGRP.AddLine(txExtP0, txExtP1)
                     MyGRP.AddLine(txExtP1, txExt1)
                     MyGRP.CloseFigure()
+                    GradBrush.Dispose()
                     GradBrush = New LinearGradientBrush(txExtP0, txExtP1, Color.DarkGray, Color.LightGray)
                     g.FillPath(GradBrush, MyGRP)
                     g.DrawPath(Pens.DarkGray, MyGRP)
@@ -336,6 +338,10 @@ Partial Module MOD_PileClass
                 Y0 = Y1 + 60 - g.MeasureString(FinalString, MyFont, 200).ToSize.Height * 0.5
                 g.DrawString(FinalString, MyFont, myBrush, X0, Y0)
             End If
+            If GradBrush IsNot Nothing Then GradBrush.Dispose()
+            MyGRP.Dispose()
+            myBrush.Dispose()
+            MyPEN.Dispose()
 
         End Sub
         ''' <summary>
@@ -589,6 +595,7 @@ Partial Module MOD_PileClass
             ' minimum. Example: a 100 px cylinder gives t = 5 and ResultantL = 10.
             N1 = Math.Sqrt((P(n).X - P(0).X) ^ 2 + (P(n).Y - P(0).Y) ^ 2)
             t = Math.Round((N1 / 20))
+            t = Math.Max(t, 1)
             ResultantL = 0.5 * (N1) / (t)
             ResultantL = Math.Max(ResultantL, 5)
             Xc = P(n).X + ResultantL * Math.Cos(Atemp)
@@ -652,7 +659,9 @@ Partial Module MOD_PileClass
             XX0 = (P1(n).X + P1(0).X) / 2 + 10
             Yy0 = (P1(n).Y + P1(0).Y) / 2 - 5
             g.DrawString(tstring, MyFont, Brushes.Black, XX0, Yy0)
-
+            MyGRP.Dispose()
+            myBrush.Dispose()
+            MyPEN.Dispose()
 
         End Sub
         ''' <summary>
