@@ -1542,6 +1542,7 @@ Public Module MOD_PILE_DEEPFND
             If OptShowInTension Then AngleDim += Math.PI
             Dim LDim As Double = Math.Sqrt((PtsAbovetip(J).X - PtsAbovetip(0).X) ^ 2 + (PtsAbovetip(J).Y - PtsAbovetip(0).Y) ^ 2)
             Dim NDim = CInt(LDim / 20)
+            NDim = Math.Max(NDim, 1)
             Dim XDim, YDim As Double
             Dim YshiftDim As Double
             XDim = 0.5 * LDim / NDim
@@ -1607,6 +1608,9 @@ Public Module MOD_PILE_DEEPFND
             y1 = ((PtsBelowtip(J).Y + PtsBelowtip(0).Y) / 2) - 5
             g.DrawString(CMB, LabelFont, Brushes.Black, CInt(x1), CInt(y1))
             LabelFont.Dispose()
+            MyPath.Dispose()
+            MyBrushC.Dispose()
+            MyPen.Dispose()
 
         End Sub
         Public Sub DrawShaftCapNoteGEOnh(ByRef g As Graphics, MyN As Integer, Xo As Integer, Yo As Integer,
