@@ -752,6 +752,8 @@ Partial Module MOD_PileClass
 
 
             g.DrawString(WRITEme, MyFont, Brushes.Black, X, Y)
+            MyPEN.Dispose()
+            myBrush.Dispose()
 
         End Sub
     End Class
