@@ -665,10 +665,14 @@ L0:
 
                     Dim KK As String = "D=" & Math.Round((ZN.MyPolar.X(M) ^ 2 + ZN.MyPolar.Y(M) ^ 2) ^ 0.5)
                     g.DrawString(KK, MyFont1, MySolidbrush, P2.X, P2.Y)
+                    MyPath.Dispose()
 
                 End If
             End If
 L0:
+            If MyPen IsNot Nothing Then MyPen.Dispose()
+            If MySolidbrush IsNot Nothing Then MySolidbrush.Dispose()
+            If MyFont1 IsNot Nothing Then MyFont1.Dispose()
         End Sub
 
         ''' <summary>
