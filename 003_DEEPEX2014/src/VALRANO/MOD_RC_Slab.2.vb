@@ -67,7 +67,7 @@ Partial Module MOD_RC_Slab
                 Slab_Reinf(i).Points(0).Z = Sections(0).h - Sections(0).Dx
                 Slab_Reinf(i).Points(1).Z = Sections(0).h - Sections(0).Dx
 
-                If i = 0 Then
+                If i = nFull_prev + 1 Then
                     Slab_Reinf(i).Points(0).Y = S_EdgeY + Edge_dis1
                     Slab_Reinf(i).Points(1).Y = S_EdgeY + Edge_dis1
                 Else
@@ -376,7 +376,7 @@ Partial Module MOD_RC_Slab
 
                         Slab_Reinf(i).L5 = 0.2 * Lx
                         Slab_Reinf(i).L4 = (Sections(0).h - 2 * (Sections(0).h - Sections(0).Dx)) * MyI.ConvDX
-                        Slab_Reinf(i).L3 = Lx - 2 * Slab_Reinf(i).L4 - 2 * Slab_Reinf(i).L5
+                        Slab_Reinf(i).L3 = 0.25
 
                         Slab_Reinf(i).L = Slab_Reinf(i).L3 + Slab_Reinf(i).L4 / Math.Cos(45 / 180 * Math.PI) + Slab_Reinf(i).L5
 
