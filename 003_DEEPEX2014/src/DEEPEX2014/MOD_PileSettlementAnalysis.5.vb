@@ -276,10 +276,10 @@ Partial Module MOD_PileSettlementAnalysis
                     FLP = tempUserCode.S(0).F_LP
                     FLPFav = tempUserCode.S(0).F_LPfavor
                     ' With AASHTO definitions the dead-load range replaces the code load factors,
-                    ' and the favourable factor takes the minimum of that range.
+                    ' and the design tension takes the weight times the minimum of that range.
                     If tempUserCode.HasAASHTOdefs Then
                         FLP = tempUserCode.S(0).FS_DeadLoad.ValMax
-                        FLPFav = tempUserCode.S(0).FS_DeadLoad.ValMin
+                        FLPFav = 1.0 / tempUserCode.S(0).FS_DeadLoad.ValMin
                     End If
                 End If
                 Call MyXL.Add_SimpleEqual("PILE", "WEIGHT", Math.Round(HP.PileWeight, DS.ProjectInfo.RoundF), DS.ProjectInfo.UnitF)
