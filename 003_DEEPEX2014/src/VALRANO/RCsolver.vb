@@ -396,7 +396,7 @@ Partial Module MOD_RCsolver_Calculations
             Else
                 ' For a slab, Asw is the bar area per Sv spacing over the width Bf. For example,
                 ' Ast = 0.5, Bf = 100 and Sv = 20 give 2.5.
-                If (MyCE.Sh > 0 Or MyCE.Sv > 0) Then Asw = MyCE.Rv.Ast * MyCE.Bf / MyCE.Sv
+                If (MyCE.Sh > 0 AndAlso MyCE.Sv > 0) Then Asw = MyCE.Rv.Ast * MyCE.Bf / MyCE.Sv
             End If
 
             Dim UseShear As Boolean = True
