@@ -210,6 +210,10 @@ Partial Module MOD_ProjectManagement
         ' Dates use the default Date-to-String conversion of the current culture.
         s = "Start Date= " & ST.Stage_StartDate & ", End Date= " & ST.Stage_EndDate & ", Duration= " & ST.Stage_Duration & " days"
         g.DrawString(s, f1, brush1, Xloc, Yloc)
+        pen.Dispose()
+        br1.Dispose()
+        brush1.Dispose()
+        f1.Dispose()
 
     End Sub
 
