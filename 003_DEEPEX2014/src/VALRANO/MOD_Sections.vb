@@ -367,7 +367,7 @@ Public Module MOD_Sections
             ' linM briefly holds the boring's bottom elevation, rounded to a whole unit because it
             ' is an Integer. Below, it is reused as the inclinometer's x position.
             If iN1.Readings Is Nothing Then
-                linM = iN1.Z_Point + iN1.DepthMax
+                linM = iN1.Z_Point - iN1.DepthMax
             Else
                 linM = iN1.Readings(0).EL(iN1.Readings(0).EL.GetUpperBound(0))
             End If
@@ -448,7 +448,7 @@ Public Module MOD_Sections
             End If
             Dim linM As Integer
             If iN1.Readings Is Nothing Then
-                linM = iN1.Z_Point + iN1.DepthMax
+                linM = iN1.Z_Point - iN1.DepthMax
             Else
                 linM = iN1.Readings(0).EL(iN1.Readings(0).EL.GetUpperBound(0))
             End If
@@ -747,12 +747,12 @@ Public Module MOD_Sections
         Public Sub FindMaxMinElevations(ByRef MyMX As Double, ByRef MyMN As Double)
             On Error Resume Next
             Dim mx As Double, mn As Double
-            If Me.HasWall Then
-                mx = Me.WallTop
-                mn = Me.WallBot
-            End If
             mx = Max(Me.MyLevels(0).EL_Left, Me.MyLevels(0).EL_Right)
             mn = Min(Me.MyLevels(0).EL_Left, Me.MyLevels(0).EL_Right)
+            If Me.HasWall Then
+                mx = Max(mx, Me.WallTop)
+                mn = Min(mn, Me.WallBot)
+            End If
 
             For i As Integer = 0 To Me.MyLevels.GetUpperBound(0)
                 mx = Max(mx, Max(Me.MyLevels(i).EL_Left, Me.MyLevels(i).EL_Right))
@@ -1064,7 +1064,7 @@ Public Module MOD_Sections
             Else
                 x0 = x2
                 yT = xR
-                DX = yT - x1
+                DX = yT - x2
             End If
 
             ' yT holds the end x and xT the end y. Screen y grows downward, so a positive angle
@@ -1073,6 +1073,7 @@ Public Module MOD_Sections
             xT = yy + Math.Tan(myAngle) * Abs(DX)
             Dim newP As New Pen(Color.Black, 3)
             g.DrawLine(newP, x0, yy, yT, xT)
+            newP.Dispose()
         End Sub
 
     End Class
@@ -1189,6 +1190,7 @@ Public Module MOD_Sections
             yB = -(xR - x2) * System.Math.Tan(AngleRight * PI / 180) + YR
             g.DrawLine(myP, x1, yL, xL, yA)
             g.DrawLine(myP, x2, YR, xR, yB)
+            myP.Dispose()
 
             Try
                 If Me.HasWater Then DrawGroundWaterTable(g, xL, xR, x1, x2, Yo, Yref, SCL, True, True, 150, MyFontMedium)
@@ -1250,6 +1252,7 @@ Public Module MOD_Sections
                 g.DrawString(mystr, MyFontC, myB, (MyX2 + XR) / 2 + 20, yB - 10)
 
             End If
+            myC.Dispose() : myF.Dispose() : myB.Dispose()
         End Sub
 
 
@@ -1281,7 +1284,7 @@ Public Module MOD_Sections
                 x1 = MyX - MySL / 2 + 3 * i : x2 = MyX + MySL / 2 - 3 * i
                 g.DrawLine(myC, x1, y1, x2, y1)
             Next
-
+            myC.Dispose() : myF.Dispose() : myP.Dispose()
         End Sub
 
     End Class
@@ -1395,6 +1398,7 @@ Public Module MOD_Sections
                     g.FillRectangle(MyBrush, Xo, yL, Width1, MySize)
                     g.DrawRectangle(Pens.Black, Xo, yL, Width1, MySize)
                 End If
+                MyBrush.Dispose()
             Next
         End Sub
         ''' <summary>
