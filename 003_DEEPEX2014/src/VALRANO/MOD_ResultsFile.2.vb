@@ -426,14 +426,13 @@ Partial Module MOD_ResultsFile
                     PG.Refresh()
                 Next
             Catch ex As Exception
-                ' These -1 values go to the local variables. The marker-mode STAGES line below
-                ' still prints the field Me.nST.
+                ' These -1 values go to the local variables and are written in both modes.
                 nST = -1 : nN = -1
                 If OptionWriteStartEnd = False Then
                     e += nST & D & nN & vbNewLine
                 Else
                     e += "NODES: " & nN & vbNewLine
-                    e += "STAGES: " & Me.nST & vbNewLine
+                    e += "STAGES: " & nST & vbNewLine
                 End If
                 e += "* Soil spring results for this wall do not exist."
                 PrintLine(nFILE, CStr(e))
