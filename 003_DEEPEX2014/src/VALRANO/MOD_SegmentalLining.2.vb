@@ -270,7 +270,7 @@ Partial Module MOD_SegmentalLining
                     RefTheta += theta_segment / 2
                     segMain.THETA_REF = RefTheta
                     segMain.THETA = mainG.THETA_DEG
-                    segMain.NAME = "AT" & mainSegnum
+                    segMain.NAME = "AT" & I
                     segMain.SectionTag = mainG.TAG
                     RefTheta += theta_segment / 2
 
@@ -281,7 +281,7 @@ Partial Module MOD_SegmentalLining
             ''''End counter
 
             Dim segCounterMirror As New SegmentalLiningPositioned(True)
-            RefTheta += theta_counter / 2
+            RefTheta += theta_counterEND / 2
             segCounterMirror.SectionTag = counterGend.TAG
 
             segCounterMirror.THETA_REF = RefTheta
@@ -385,7 +385,7 @@ Partial Module MOD_SegmentalLining
                     RefTheta += theta_segment / 2
                     segMain.THETA_REF = RefTheta
                     segMain.THETA = mainG.THETA_DEG
-                    segMain.NAME = "A" & mainSegnum
+                    segMain.NAME = "A" & I
                     segMain.SectionTag = mainG.TAG
                     ring.SEGS.Add(segMain)
                     RefTheta += theta_segment / 2
@@ -470,7 +470,7 @@ Partial Module MOD_SegmentalLining
                     RefTheta += theta_segment / 2
                     segMain.THETA_REF = RefTheta
                     segMain.THETA = mainG.THETA_DEG
-                    segMain.NAME = "AT" & mainSegnum
+                    segMain.NAME = "AT" & I
                     segMain.SectionTag = mainG.TAG
                     RefTheta += theta_segment / 2
 
@@ -481,7 +481,7 @@ Partial Module MOD_SegmentalLining
             ''''End counter
 
             Dim segCounterMirror As New SegmentalLiningPositioned(True)
-            RefTheta += theta_counter / 2
+            RefTheta += theta_counterEND / 2
             segCounterMirror.SectionTag = counterGend.TAG
 
             segCounterMirror.THETA_REF = RefTheta
@@ -599,7 +599,7 @@ Partial Module MOD_SegmentalLining
                     RefTheta += theta_segment / 2
                     segMain.THETA_REF = RefTheta
                     segMain.THETA = mainG.THETA_DEG
-                    segMain.NAME = "AT" & mainSegnum
+                    segMain.NAME = "AT" & I
                     segMain.SectionTag = mainG.TAG
                     RefTheta += theta_segment / 2
                     ring.SEGS.Add(segMain)
