@@ -43,6 +43,12 @@ Partial Public Class Tunnel_Wizard
                     ig = 0
                 End If
                 Dim tr As TunnelRingTemplate = SegmentalRingGenerator.GenerateStartRingRectWithOneKeyTwoCountersQuickTapper(P3.TunnelData.PANELS, 2.0 * ro, heq, P3.GeneralInfo, P3.TunnelData, P3.Bolts)
+                If tr Is Nothing Then
+                    ' The generator finds no segment section for this radius: the tunnel is added
+                    ' without a ring, as with no template chosen, and the user is told so.
+                    MsgBox("No ring template could be generated for a radius of " & Math.Round(ro, 4) & ". The tunnel is added without a ring template; add one in the ring template form.", MsgBoxStyle.Exclamation, MyProgName & ": Ring template")
+                    Exit Sub
+                End If
                 tr.GASKET_TAG = P3.TunnelData.GASKETS(ig).TAG
                 ' Numbered from the count before the add, so the first template is "Ring Template
                 ' 1".
