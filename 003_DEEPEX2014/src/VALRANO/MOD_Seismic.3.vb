@@ -405,7 +405,7 @@ Partial Module MOD_Seismic
 
             If (ST.EQ_Hexc = False) Then
                 tIsur = iSUR
-                H = R.yp(iSUR) - R.yp(N)
+                H = R.yp(iSUR) - R.yp(nBase)
                 ' Top is 2F*p/H and bottom is 2F/H - top, so the area is F for p up to 100. At
                 ' p=100 this is a triangle. Above 100 the bottom stays 0 and the area becomes p%
                 ' of F. Example: F=100, H=10, p=70 gives top 14, bottom 6.
@@ -425,7 +425,7 @@ Partial Module MOD_Seismic
                 Next I
 
                 EQ_I(iSUR) = 0
-                EQ_J(N) = 0
+                EQ_J(nBase) = 0
             Else
                 tIsur = iSUR
                 H = R.yp(tIsur) - R.yp(nBase)
