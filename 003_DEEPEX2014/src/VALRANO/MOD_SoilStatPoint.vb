@@ -363,11 +363,11 @@ Module MOD_SoilStatPoint
                 Case Is = Input_CASANGRANDE_CUP_BLOWS : Return 0
                 Case Is = Input_Cone_Penetration_Initial : Return 2
                 Case Is = Input_Cone_Penetration_Final : Return 2
-                Case Is = Input_Pmax : Return CInt("Pmax")
+                Case Is = Input_Pmax : Return 2 + Project3D.GeneralInfo.RoundF
                 Case Is = Input_VoidRatio : Return 3
                 Case Is = Input_CompressionRatio : Return 4
                 Case Is = Input_RecompressionRatio : Return 4
-                Case Is = Input_Cv : Return CInt("Cv")
+                Case Is = Input_Cv : Return 10
 
             End Select
 
@@ -397,7 +397,7 @@ Module MOD_SoilStatPoint
                 Case Is = INPUT_CPT_Qt : Return "qt"
                 Case Is = Input_SU : Return MyI.UnitC
                 Case Is = Input_ConfiningPressure : Return "psi"
-                Case Is = Input_CompressiveStrength : Return "psi"
+                Case Is = Input_CompressiveStrength : Return MyI.UnitFy
                 Case Is = Input_eF_StrainAtFailure : Return "%"
                 Case Is = Input_eF_Peak : Return "%"
                 Case Is = Input_SU_peak : Return MyI.UnitC
@@ -474,7 +474,7 @@ Module MOD_SoilStatPoint
 
                 Case Is = Input_MOISTURE_PERCENT : Return 1
 
-                Case Is = Input_Pmax : Return CDbl("Pmax")
+                Case Is = Input_Pmax : Return u.S
                 ' Cv is an area per unit time, so the length factor is squared. A length factor of
                 ' 0.3048 gives 0.0929.
                 Case Is = Input_Cv : Return u.L ^ 2
@@ -530,11 +530,11 @@ Module MOD_SoilStatPoint
                     If MyI.UnitSystem = 1 Then Return "psi" Else Return MyI.UnitS
                 Case Is = Item_OCR : Return " "
                 Case Is = Item_Bond : Return MyI.UnitQ
-                Case Is = Item_DensityDry : Return MyI.UnitS
+                Case Is = Item_DensityDry : Return MyI.UnitDS
                 Case Is = Item_VoidRatio : Return " "
                 Case Is = Item_Cc : Return " "
                 Case Is = Item_Cr : Return " "
-                Case Is = Item_Cv : Return "Cv"
+                Case Is = Item_Cv : Return MyI.UnitL & "2/year"
                 Case Is = Item_PI : Return " "
                 Case Is = Item_LL : Return " "
                 Case Is = Item_PL : Return " "
