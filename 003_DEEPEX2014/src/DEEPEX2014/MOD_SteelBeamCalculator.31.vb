@@ -400,8 +400,8 @@ Partial Module MOD_SteelBeamCalculator
                 VplRD_y = BS5950_Shear_VplRD(Avy, Fy, C, MyI, MyCalc, "z")
 
                 'Step 3:
-                V_ratio_x = L.Vx / VplRD_x
-                V_ratio_y = L.Vy / VplRD_y
+                V_ratio_x = Math.Abs(L.Vx) / VplRD_x
+                V_ratio_y = Math.Abs(L.Vy) / VplRD_y
 
 
                 MyCalc.Add_TwoParameterFractionExtended("Shear capacity stress check RAT", "vy", "V", "y.ed", "", "V", "yRD", "", Math.Round(V_ratio_x, 3), " ")
