@@ -103,8 +103,8 @@ Partial Module MOD_SteelBeamCalculator
 
                 ' L.Vx is checked against the y shear resistance and L.Vy against the z shear
                 ' resistance.
-                VcxC = L.Vx / VcyPl
-                VczC = L.Vy / VczPl
+                VcxC = Math.Abs(L.Vx) / VcyPl
+                VczC = Math.Abs(L.Vy) / VczPl
 
                 MyCalc.Add_TwoParameterFractionExtended("Shear capacity stress check RAT", "vy", "V", "y.ed", "", "V", "yRD", "", CStr(Math.Round(VcxC, 3)), " ")
                 MyCalc.Add_TwoParameterFractionExtended("Shear capacity stress check RAT", "vz", "V", "z.ed", "", "V", "zRD", "", CStr(Math.Round(VczC, 3)), " ")
