@@ -77,8 +77,8 @@ Partial Module MOD_SteelBeamCalculator
             Dim Sry As Double
             Dim Srz As Double
             'check shear capacity
-            Sry = L.Vx / Vzplrd
-            Srz = L.Vy / Vyplrd
+            Sry = Math.Abs(L.Vx) / Vzplrd
+            Srz = Math.Abs(L.Vy) / Vyplrd
             MyCalc.Add_TwoParameterFractionExtended("Shear capacity stress check RAT", "vy", "V", "y.ed", "", "V", "zRD", "", System.Math.Round(Sry, 3), " ")
             MyCalc.Add_TwoParameterFractionExtended("Shear capacity stress check RAT", "vz", "V", "z.ed", "", "V", "yRD", "", System.Math.Round(Srz, 3), " ")
 
