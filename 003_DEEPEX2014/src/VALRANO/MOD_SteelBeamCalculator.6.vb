@@ -181,7 +181,7 @@ Partial Module MOD_SteelBeamCalculator
                         ' Linear between Mp at lambda-p and Fy Syy at lambda-r, then capped at Mp.
                         Mnc2 = Mnc - (Mnc - MyS.Fy * MyS.Syy) * (RTflange - RTSect) / (RTWeb - RTSect)
                         MyCaptionX = "Mn2= Mp - (Mp - Fy Syy) * (Lamda - LamdaP) / (LamdaR - LamdaP) = " & Math.Round(Mnc2, 3) & " EQ. F7-2"
-                        MyXML.MyRow.Add("<row><c>< x v='" & MyCaptionX & "'/></c></row>")
+                        MyXML.MyRow.Add("<row><c><x v='" & MyCaptionX & "'/></c></row>")
                         Mnc2 = Math.Min(Mnc, Mnc2)
                         If Mnc2 < MuY_AISC_360_22 Then MyEQ = "AISC 360-22: EQ. F7-2 controls"
                         MuY_AISC_360_22 = Math.Min(Mnc2, MuY_AISC_360_22)
@@ -193,18 +193,18 @@ Partial Module MOD_SteelBeamCalculator
                         ' The effective width can never exceed the clear flange width.
                         be = Math.Min(be, MyV)
                         MyCaptionX = "be= 1.92 tf Sqrt(E/Fy)(1 - (0.38 / Lamda) Sqrt(E / MyS.Fy)) = " & Math.Round(be, 3) & " inch Eq. F7-4 not greater b Table 4.1"
-                        MyXML.MyRow.Add("<row><c>< x v='" & MyCaptionX & "'/></c></row>")
-                        MyV = MyS.tf * (MyS.bf - be) * (0.5 * (MyS.D - 0.5 * MyS.tf)) ^ 2
-                        MyCaptionX = "reduction in compression flange Ixx.m = tf (bf - be)(0.5 * (D - 0.5tf)) ^ 2= " & Math.Round(MyV, 3) & " in4"
-                        MyXML.MyRow.Add("<row><c>< x v='" & MyCaptionX & "'/></c></row>")
-                        ' This is an approximate elastic modulus taken at half depth after
+                        MyXML.MyRow.Add("<row><c><x v='" & MyCaptionX & "'/></c></row>")
+                        MyV = MyS.tf * (MyV - be) * (0.5 * (MyS.bf - MyS.tf)) ^ 2
+                        MyCaptionX = "reduction in compression flange Iyy.m = tf (b - be)(0.5 * (bf - tf)) ^ 2= " & Math.Round(MyV, 3) & " in4"
+                        MyXML.MyRow.Add("<row><c><x v='" & MyCaptionX & "'/></c></row>")
+                        ' This is an approximate elastic modulus taken at half width after
                         ' removing the lost flange width. The result is then capped at Fy Syy.
-                        SE = (MyS.Ixx - MyV) / (0.5 * MyS.D)
+                        SE = (MyS.Syy * 0.5 * MyS.bf - MyV) / (0.5 * MyS.bf)
 
-                        MyCaptionX = "Se.xx= (Ixx - Ixx.m)/0.5D = " & Math.Round(SE, 3) & " in3 approximate"
+                        MyCaptionX = "Se.yy= (Iyy - Iyy.m)/0.5bf = " & Math.Round(SE, 3) & " in3 approximate"
                         Mnc2 = MyS.Fy * SE
                         Mnc2 = Math.Min(Mnc2, Fc)
-                        MyXML.MyRow.Add("<row><c>< x v='" & MyCaptionX & "'/></c></row>")
+                        MyXML.MyRow.Add("<row><c><x v='" & MyCaptionX & "'/></c></row>")
 
                         If Mnc2 < MuY_AISC_360_22 Then MyEQ = "AISC 360-22: EQ. F7-3, F7-4"
                         MuY_AISC_360_22 = Math.Min(Mnc2, MuY_AISC_360_22)
@@ -236,7 +236,7 @@ Partial Module MOD_SteelBeamCalculator
                         ' Linear between Mp and Fy Syy over the web limits, then capped at Mp.
                         Mnc3 = Mnc - (Mnc - Fc) * (MyC122 - RTflange) / (RTWeb - RTflange)
                         MyCaptionX = "Mn3= Mp - (Mp - Fy Sxx) * (Lamdaw - LamdaPW) / (LamdaRW - LamdaPW) = " & Math.Round(Mnc3, 3) & " EQ. F7-3"
-                        MyXML.MyRow.Add("<row><c>< x v='" & MyCaptionX & "'/></c></row>")
+                        MyXML.MyRow.Add("<row><c><x v='" & MyCaptionX & "'/></c></row>")
                         Mnc3 = Math.Min(Mnc3, Mnc)
                         If Mnc3 < MuY_AISC_360_22 Then
                             MyEQ = "AISC 360-22: F7-6 web local buckling controls"
@@ -244,9 +244,9 @@ Partial Module MOD_SteelBeamCalculator
                         End If
 
                     Case 2 'elastic buckling F7-4
-                        ' The slender-web result replaces any flange-governed value rather than
-                        ' taking the lesser, so it must stay computed after the flange Select.
-                        MuY_AISC_360_22 = 0.0#
+                        ' The slender-web result is compared with any flange-governed value and
+                        ' the lesser is kept, so it must stay computed after the flange Select.
+                        Dim MnFlange As Double = MuY_AISC_360_22
                         'F7-4
                         Mnc3 = 2 * (MyS.bf - 2.0# * MyS.tw) * MyS.tw / (MyS.D * MyS.tw)
                         MyCaptionX = GREEK_ALPHA & "w= 2 (bf -2 tw) * tw / (D tw) = " & Math.Round(Mnc3, 3) & " for slender HSS but calculated for flange"
@@ -254,9 +254,9 @@ Partial Module MOD_SteelBeamCalculator
                         Mnc2 = 1.0# - (Mnc3 / (1200.0# + 300.0# * Mnc3)) * (((MyS.bf - (2.0# * MyS.tw)) / MyS.tf) - (5.7 * Math.Sqrt(MyS.E / MyS.Fy)))
                         MyCaptionX = "rpg= 1 - " & GREEK_ALPHA & "W/(1200 + 300 " & GREEK_ALPHA & "W) (T/tw - 5.7 (E/Fy)^0.5)= " & Math.Round(Mnc2, 3) & ",Eq. F5-6"
                         MyXML.MyRow.Add("<row><c><x v='" & MyCaptionX & "'/></c></row>")
-                        MuY_AISC_360_22 = (Mnc2 * MyS.Fy * MyS.Sxx)
-                        MyCaptionX = "Mn = Rpg Fy Sxx = " & Math.Round(MuY_AISC_360_22, 3) & " k-in"
-                        MyEQ = "AISC 360-22: EQ F7-7"
+                        MuY_AISC_360_22 = Math.Min(Mnc2 * MyS.Fy * MyS.Syy, MnFlange)
+                        MyCaptionX = "Mn = Rpg Fy Syy = " & Math.Round(Mnc2 * MyS.Fy * MyS.Syy, 3) & " k-in"
+                        If MuY_AISC_360_22 < MnFlange Then MyEQ = "AISC 360-22: EQ F7-7"
                 End Select
 
                 'lateral torsial buckling F7-10 n Plastic
@@ -270,7 +270,7 @@ Partial Module MOD_SteelBeamCalculator
                 be = (Math.Min(MyB.Lb * 12.0#, MyB.Ly * 12.0#))
                 ' Up to the plastic length there is no lateral-torsional reduction.
                 If be > Mnc2 Then
-                    Fcr = 2.0# * MyS.E * MyS.rX * Math.Sqrt(MyS.J * MyS.A) / (0.7 * MyS.Fy * MyS.Sxx)
+                    Fcr = 2.0# * MyS.E * MyS.rX * Math.Sqrt(MyS.J * MyS.A) / (0.7 * MyS.Fy * MyS.Syy)
                     If be > Fcr Then
                         Mnc = 2.0# * MyS.E * MyB.Cb * Math.Sqrt(MyS.J * MyS.A) / (be / MyS.rY)
                         If Mnc < MuY_AISC_360_22 Then
