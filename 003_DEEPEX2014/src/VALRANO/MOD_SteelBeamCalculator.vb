@@ -16,7 +16,7 @@ Partial Module MOD_SteelBeamCalculator
                     PhiB = Phi
                 Case 2
                     Phi = 0.6
-                    If MyS.Type = MyEnums.eSteelType.TUBE Then PhiV = 0.7
+                    If MyS.Type = MyEnums.eSteelType.TUBE Then Phi = 0.7
                     PhiB = Phi
                 Case 3
                     Phi = 0.7
@@ -280,7 +280,7 @@ Partial Module MOD_SteelBeamCalculator
                 MyXML.Add_SimpleText(Text)
                 ' Three wall thicknesses are deducted from the width before dividing by tP.
                 Lamda = (MyS.bf - 3 * MyS.tP) / MyS.tP
-                Text = "Examine ratio " & GREEK_Lamda & "= (Bf-3 tp)/ tp = " & Math.Round(MyS.D, 3) & "/(" & Math.Round(MyS.tP, 3) & ")= " & Math.Round(Lamda, 3)
+                Text = "Examine ratio " & GREEK_Lamda & "= (Bf-3 tp)/ tp = " & Math.Round(MyS.bf - 3 * MyS.tP, 3) & "/(" & Math.Round(MyS.tP, 3) & ")= " & Math.Round(Lamda, 3)
                 MyXML.Add_SimpleText(Text)
                 If MyS.IsColdFormed Then
                     LamdaR = 1.28 * Math.Sqrt(MyS.E / MyS.Fy)
