@@ -107,7 +107,7 @@ Partial Module MOD_SteelConnectionCalculator
                         MyWminusT = MyT * MyLoc(I, J)
                         MyTension = MyBminusT - (MyBoltD * J - MyBoltD / 2)
                         MyAvailT = MyWminusT - (MyBoltD * I - MyBoltD / 2)
-                        PhiVn = 0.75 * 0.6 * MyPlateFy * (MyWminusT + MyWminusT) / (I * J)
+                        PhiVn = 0.75 * 0.6 * MyPlateFy * (MyWminusT + MyBminusT) / (I * J)
                         ' 0.6375 is 0.75 * 0.85.
                         PhiVnRN = 0.6375 * MyPlateFu * (MyAvailT + MyTension) / (I * J)
                         Rcalc = Math.Min(PhiVn, PhiVnRN)
@@ -460,7 +460,7 @@ Partial Module MOD_SteelConnectionCalculator
                         MyWminusT = MyT * MyLoc(I, J)
                         MyTension = MyBminusT - (MyBoltD * J - MyBoltD / 2)
                         MyAvailT = MyWminusT - (MyBoltD * I - MyBoltD / 2)
-                        PhiVn = 0.75 * 0.6 * MyPlateFy * (MyWminusT + MyWminusT) / (I * J)
+                        PhiVn = 0.75 * 0.6 * MyPlateFy * (MyWminusT + MyBminusT) / (I * J)
                         PhiVnRN = 0.6375 * MyPlateFu * (MyAvailT + MyTension) / (I * J)
                         Rcalc = Math.Min(PhiVn, PhiVnRN)
                         If (Rcalc < Rtot) Then Rtot = Rcalc
@@ -497,7 +497,7 @@ Partial Module MOD_SteelConnectionCalculator
             Dim PHI As Double
             Select Case MyDesignCode
                 ' An unlisted code leaves PHI at 0, so the weld strength returned is 0.
-                Case 0 : PHI = 0.3
+                Case 0 : PHI = 0.5
                 Case 1 : PHI = 0.75
                 Case 2 : PHI = 0.75
                 Case 3 : PHI = 0.5
