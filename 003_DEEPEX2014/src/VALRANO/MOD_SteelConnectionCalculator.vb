@@ -16,8 +16,8 @@ Partial Module MOD_SteelConnectionCalculator
             Dim EqResult3 As StiffenerEquationResult = New StiffenerEquationResult(3)
             Dim A As Double
 
-            EqResult2.Equation = "ASD K1-2"
-            EqResult3.Equation = "ASD K1-3"
+            EqResult2.EquationName = "ASD K1-2"
+            EqResult3.EquationName = "ASD K1-3"
 
             'Initialization
             EqResult2.StiffenerForceReqT = 0.0
@@ -92,8 +92,8 @@ OVER:
             Dim EqResult4 As StiffenerEquationResult = New StiffenerEquationResult(4)
             Dim EqResult5 As StiffenerEquationResult = New StiffenerEquationResult(5)
             Dim A As Double, B As Double
-            EqResult4.Equation = "ASD K1-4"
-            EqResult5.Equation = "ASD K1-5"
+            EqResult4.EquationName = "ASD K1-4"
+            EqResult5.EquationName = "ASD K1-5"
 
             EqResult4.StiffenersRequired = 0
             EqResult5.StiffenersRequired = 0
@@ -157,8 +157,8 @@ OVER:
             Dim EqResult7 As StiffenerEquationResult = New StiffenerEquationResult(7)
             Dim A As Double, B As Double
             Dim LocalNewTextLine As Double
-            EqResult6.Equation = "ASD K1-6"
-            EqResult7.Equation = "ASD K1-7"
+            EqResult6.EquationName = "ASD K1-6"
+            EqResult7.EquationName = "ASD K1-7"
 
             EqResult6.StiffenersRequired = 0
             EqResult7.StiffenersRequired = 0
@@ -222,7 +222,7 @@ OVER:
 
             LocalNewTextLine = Math.Max(MyPComp, MyPtension)
             EqResult8.StiffenersRequired = 0
-            EqResult8.Equation = "ASD K1-8"
+            EqResult8.EquationName = "ASD K1-8"
             ' A zero or negative load marks K1-8 as not applied and avoids dividing by zero.
             If LocalNewTextLine <= 0.0 Then
                 EqResult8.StiffenersRequired = -1
