@@ -327,7 +327,7 @@ Partial Module MOD_SteelBeamCalculator
                     MyCalc.Add("<row><c><x v='" & Text & "'/></c></row>")
                     ' The web ratio uses D in place of bf. Example: D = 300, tP = 10 gives 28.
                     lambda = (MyS.D - 2.0 * MyS.tP) / MyS.tP
-                    Text = "Examine ratio " & GREEK_Lamda & "= (D-2 tp)/ tp = " & Math.Round(MyS.D, 3) & "/(" & Math.Round(MyS.tP, 3) & ")= " & Math.Round(lambda, 3)
+                    Text = "Examine ratio " & GREEK_Lamda & "= (D-2 tp)/ tp = " & Math.Round(MyS.D - 2.0 * MyS.tP, 3) & "/(" & Math.Round(MyS.tP, 3) & ")= " & Math.Round(lambda, 3)
                     MyCalc.Add("<row><c><x v='" & Text & "'/></c></row>")
                     lambdap = 2.42 * Math.Sqrt(MyS.E / MyS.Fy)
                     lambdar = 5.7 * Math.Sqrt(MyS.E / MyS.Fy)
@@ -340,7 +340,8 @@ Partial Module MOD_SteelBeamCalculator
                     RText = "Table I1.1b"
                     MyCalc.Add("<row><c><x v='" & Text & "'/></c></row>")
                     lambda = (MyS.D - 2.0 * MyS.tP) / MyS.tP
-                    Text = "Examine ratio " & GREEK_Lamda & "= (D-2 tp)/ tp = " & Math.Round(MyS.D, 3) & "/(" & Math.Round(MyS.tP, 3) & ")= " & Math.Round(lambda, 3)
+                    Text = "Examine ratio " & GREEK_Lamda & "= (D-2 tp)/ tp = " & Math.Round(MyS.D - 2.0 * MyS.tP, 3) & "/(" & Math.Round(MyS.tP, 3) & ")= " & Math.Round(lambda, 3)
+                    MyCalc.Add("<row><c><x v='" & Text & "'/></c></row>")
                     lambdap = 3.0 * Math.Sqrt(MyS.E / MyS.Fy)
                     lambdar = 5.7 * Math.Sqrt(MyS.E / MyS.Fy)
                     Text = GREEK_Lamda & "p= 3 (E/Fy)^0.5 =  " & Math.Round(lambdap, 3)
