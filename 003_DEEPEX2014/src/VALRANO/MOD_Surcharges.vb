@@ -455,7 +455,7 @@ Partial Module MOD_Surcharges
             gp.AddLine(Xi, Yi - 4, Xi, Yi + 4)
             g.FillPath(Hb, gp)
             g.DrawPath(p, gp)
-            s1 = S.Name & " P=" & CStr(Math.Round(S.Pz(MyN), 2)) & " " & MyI.UnitF
+            s1 = S.Name & " P=" & CStr(Math.Round(S.Pz(N1), 2)) & " " & MyI.UnitF
             g.DrawString(s1, myF, b, Xi + 1, Yi + 4)
             Hb.Dispose()
             p.Dispose()
