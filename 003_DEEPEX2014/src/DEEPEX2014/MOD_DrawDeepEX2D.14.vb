@@ -36,6 +36,7 @@ Partial Module MOD_DrawDeepEX2D
             Dim CBrush As SolidBrush = New SolidBrush(Color.Black)
             Dim cPen As Pen = New Pen(Color.Red)
             cPen.Width = 3
+            Try
 
             ' A reversed axis starts its mapping from the maximum and runs backwards: pixel =
             ' origin + (value - Xmin) * XDIR * XScale. Example: with ReverseY, Ymax 10, YScale 10
@@ -881,7 +882,11 @@ Partial Module MOD_DrawDeepEX2D
                 Next PL
 
             End If
-
+            Finally
+                MyPath.Dispose()
+                CBrush.Dispose()
+                cPen.Dispose()
+            End Try
 
         End Sub
 
