@@ -251,7 +251,7 @@ Module MOD_DrawUtilityLines
                                 g.DrawPath(MyPENno, myGP)
                             End If
                             U.MyDP.GRP.AddPath(myGP, False)
-
+                            myGP.Dispose()
                         End If
                     Next 'i
                 End If
@@ -375,6 +375,7 @@ Module MOD_DrawUtilityLines
                             End If
 
                             U.MyDPsection.GRP.AddPath(myGP, False)
+                            myGP.Dispose()
                         End If
                     Next 'i
 
