@@ -202,6 +202,13 @@ skipL:
 
             Catch ex As Exception
             End Try
+            PenLoad.Dispose()
+            PenLine.Dispose()
+            BrushM.Dispose()
+            BrushFill.Dispose()
+            BrushText.Dispose()
+            mVEC.Dispose()
+            pVEC.Dispose()
 
         End Sub
 
