@@ -59,7 +59,7 @@ Partial Module MOD_DrawDeepEX2D
                         YY1 = Yo + (MyG.Ymax - MyWW.RES.EL(i)) * ScaleY
                         ' Bands are at least 3 pixels tall and, below, at least 1 pixel wide, so
                         ' very thin segments stay visible.
-                        h1 = Math.Max(YY2 - YY1, 3)
+                        h1 = Math.Max(YY1 - YY2, 3)
                         If MyWW.RES.DoNotUseBaseWall(i, MyN) = True Then GoTo skipL
                         ' Any exception while reading the results or capacities paints that band
                         ' red instead of stopping the drawing.
