@@ -628,14 +628,7 @@ Partial Module MOD_Footings
             '' If the footing is located below the two edges..... then return 0
             If F1.z(MyN) < Min(zB1, zB2) Then Exit Function
 
-            ' Common elevation of left and right
-            If (zB1 = zB2) And (F1.z(MyN) >= zB1) Then
-                MP_FootingWithinSlice = Area * P
-                xL = Min(l7, x2)
-                xR = Max(l8, x1)
-                Exit Try
-            End If
-
+            ' Footing at or above both edges (a common elevation included)
             If F1.z(MyN) >= Max(zB1, zB2) Then
                 MP_FootingWithinSlice = Area * P
                 xL = Min(l7, x2)
@@ -663,11 +656,6 @@ Partial Module MOD_Footings
                 If l5 > l8 And l5 <= l7 Then
                     xL = Min(l5, x2) : xR = Max(l8, x1)
                     MP_FootingWithinSlice = P * (Area) * (xL - xR) / (Min(l7, x2) - Max(l8, x1))
-                    ' Here the lever arm strip runs from the footing's left edge (clipped to x1)
-                    ' to the intersection (clipped to x2). The load fraction above uses the
-                    ' same strip.
-                    xL = Min(l5, x2)
-                    xR = Max(l8, x1)
                     Exit Try
                 End If
             End If
