@@ -150,8 +150,9 @@ Partial Module MOD_DeepCalculator
                 ' A trapezoid of ordinate P with tapers Htr and HtrB has area P*(2Hexc - Htr -
                 ' HtrB)/2, solved here for P. Example: Fx = 90, Hexc = 10, Htr = 2, HtrB = 0 gives
                 ' P = 180/18 = 10.
-                If (2 * _Hexc - _Htr - _HtrB) = 0.0 Then Throw New DivideByZeroException()
-                FACT = 2.0 * FxADJ / (2 * _Hexc - _Htr - _HtrB)
+                Dim HexcNet As Double = 2 * _Hexc - _Htr - _HtrB
+                If HexcNet = 0.0 Then Throw New DivideByZeroException()
+                FACT = 2.0 * FxADJ / HexcNet
                 tempECHO &= MySpaceS & vbTab & "* Maximum apparent pressure: Pbot = 2 Fx / (2 x Hexcavation - Htr - HtrB) =" & Math.Round(FACT, 3) & DS.ProjectInfo.UnitS & vbCrLf
                 MyXML.Add_TwoParameterFraction("Max. apparent earth pressure " & GREEK_Sigma, "h.Trap", "2 F", "x.Trapezoid", "2 Hexc - Htop - Hbot", "", Math.Round(FACT, 3), DS.ProjectInfo.UnitS)
 
