@@ -1541,8 +1541,7 @@ Public Module MOD_PILE_DEEPFND
             Dim AngleDim As Double = alpha
             If OptShowInTension Then AngleDim += Math.PI
             Dim LDim As Double = Math.Sqrt((PtsAbovetip(J).X - PtsAbovetip(0).X) ^ 2 + (PtsAbovetip(J).Y - PtsAbovetip(0).Y) ^ 2)
-            Dim NDim = CInt(LDim / 20)
-            NDim = Math.Max(NDim, 1)
+            Dim NDim = Math.Max(CInt(LDim / 20), 1)
             Dim XDim, YDim As Double
             Dim YshiftDim As Double
             XDim = 0.5 * LDim / NDim
