@@ -45,9 +45,9 @@ Partial Module MOD_DesignSections
                         MyST.ActiveCFS.AnalyzeWallThrustsActive(MyN, MyW, DR_Side, MyST, DS, P3.Borings(DS.BoringIndex), MySoils, TXT_Up, MyFRM, True, OptShowFRMB, MyST.EQ_Use, True, MyScratch, OptRecordScratch, P3, Windex)
                     Else
                         tempACT3D.DetermineArchingRatios(MyN, MyW, DR_Side, MyST, DS, MyB, MySoils, TXT_Up, MyFRM, True, True, MyST.EQ_Use, MyST.ActiveCFS.IsCalculated, RATACT_3D2D, MyScratch, OptRecordScratch, P3, Windex)
-                        ' The flag is set here, in the calculated branch above and in the simple wedge branch. The
-                        ' AnalyzeWallThrustsActive branch is not given RATACT_3D2D, so its flag
-                        ' stays False.
+                        ' The flag is set here, in the calculated branch above and in the simple
+                        ' wedge branch. The AnalyzeWallThrustsActive branch is not given
+                        ' RATACT_3D2D, so its flag stays False.
                         RATACT_3D2D.IsCalculated = True
                     End If
                 End If
