@@ -187,8 +187,8 @@ Class liningLatticeBeam
     ''' </summary>
     Public Sub ReadToXML(ByRef x1 As System.Xml.XmlNode)
 
-        ' Values are read from attributes and child nodes by local name. Unknown names are ignored, and missing
-        ' ones leave the field unchanged.
+        ' Values are read from attributes and child nodes by local name. Unknown names are
+        ' ignored, and missing ones leave the field unchanged.
         For Each x As Xml.XmlNode In x1.Attributes.Cast(Of Xml.XmlNode)().Concat(x1.ChildNodes.Cast(Of Xml.XmlNode)())
 
             Select Case x.LocalName
