@@ -1123,7 +1123,6 @@ Module MOD_ImportABIM
         Private Sub DeactivateSupports(ByRef L As String(), ByRef iST As Integer, ByRef DS As DesignSection, ByRef IndexSTR As Integer(), ByRef IndexSLB As Integer(), ByRef IndexTB As Integer(), ByRef IndexRAK As Integer())
             Dim ind As Integer
             Dim IsWallElement As Boolean = False
-            ind -= 1
             Select Case L(1).ToUpper
                 Case "ANCHOR"
                     ' The record number is 1-based per support type, as in ActivateSupports.
