@@ -1060,12 +1060,11 @@ Public Module MOD_Sections
             If Math.Cos(myAngle) >= 0 Then
                 x0 = x1
                 yT = xL
-                DX = yT - x1
             Else
                 x0 = x2
                 yT = xR
-                DX = yT - x2
             End If
+            DX = yT - x0
 
             ' yT holds the end x and xT the end y. Screen y grows downward, so a positive angle
             ' ends the line lower: 10 degrees over 100 px ends about 17.6 px below the support
