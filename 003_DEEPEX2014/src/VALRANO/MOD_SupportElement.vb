@@ -1271,9 +1271,10 @@ Public Module MOD_SupportElement
                         EndNode.Z = MyS.GetCenterElevation(P.Surfaces3D, P)
                         If Type = SupportElement.Type_Strut Then
                             Dim MyDZ As Double = StartNode.Z - EndNode.Z
-                            Dim MyDX As Double = If(Math.Round(Math.Sin(Mod_Math.RAD(MySupport.Angle)), 4) = 0, MySupport.Lfree, Math.Round(MyDZ / Math.Sin(Mod_Math.RAD(MySupport.Angle)), 6))
+                            Dim SinA As Double = Math.Sin(Mod_Math.RAD(MySupport.Angle))
+                            Dim MyDX As Double = If(Math.Round(SinA, 4) = 0, MySupport.Lfree, Math.Round(MyDZ / SinA, 6))
                             MySupport.Lfree = MyDX
-                            If Math.Round(Math.Abs(Math.Sin(Mod_Math.RAD(MySupport.Angle))), 4) <> 1.0R Then
+                            If Math.Round(Math.Abs(SinA), 4) <> 1.0R Then
                                 EndNode.X = StartNode.X + MyDX * Math.Cos(Mod_Math.RAD(MySupport.Angle)) * Math.Cos(Mod_Math.RAD(RotationFromX))
                                 EndNode.Y = StartNode.Y + MyDX * Math.Cos(Mod_Math.RAD(MySupport.Angle)) * Math.Sin(Mod_Math.RAD(RotationFromX))
                             End If
