@@ -1015,8 +1015,7 @@ SKIPRB:
                 ' first length tried already fails; starting from 13.3, a failure at 5 restores
                 ' 13.3.
                 If mTB < (SP.Fx(iTB) * myCode) Then
-                    SP.Lfix = M1 + M2
-                    If M1 < M Then SP.Lfix = M
+                    If M1 < M Then SP.Lfix = M Else SP.Lfix = M1 + M2
                     Dx = SP.Lfix
                     Err = " "
                     Pf = Tieback_CAPG(iTB, SP, ST(iTB), ST(iTB).Water, MyW, MyB,
