@@ -254,9 +254,10 @@ Partial Module MOD_SteelBeamCalculator
                         Mnc2 = 1.0# - (Mnc3 / (1200.0# + 300.0# * Mnc3)) * (((MyS.bf - (2.0# * MyS.tw)) / MyS.tf) - (5.7 * Math.Sqrt(MyS.E / MyS.Fy)))
                         MyCaptionX = "rpg= 1 - " & GREEK_ALPHA & "W/(1200 + 300 " & GREEK_ALPHA & "W) (T/tw - 5.7 (E/Fy)^0.5)= " & Math.Round(Mnc2, 3) & ",Eq. F5-6"
                         MyXML.MyRow.Add("<row><c><x v='" & MyCaptionX & "'/></c></row>")
-                        MuY_AISC_360_22 = Math.Min(Mnc2 * MyS.Fy * MyS.Syy, MnFlange)
-                        MyCaptionX = "Mn = Rpg Fy Syy = " & Math.Round(Mnc2 * MyS.Fy * MyS.Syy, 3) & " k-in"
-                        If MuY_AISC_360_22 < MnFlange Then MyEQ = "AISC 360-22: EQ F7-7"
+                        Dim MnWeb As Double = Mnc2 * MyS.Fy * MyS.Syy
+                        MuY_AISC_360_22 = Math.Min(MnWeb, MnFlange)
+                        MyCaptionX = "Mn = Rpg Fy Syy = " & Math.Round(MnWeb, 3) & " k-in"
+                        If MnWeb < MnFlange Then MyEQ = "AISC 360-22: EQ F7-7"
                 End Select
 
                 'lateral torsial buckling F7-10 n Plastic
