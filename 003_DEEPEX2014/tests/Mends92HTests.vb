@@ -16,9 +16,9 @@ Public Class Mends92HTests
             .Name = "A", .TAG = "T", .UnitSpeed = MOD_SubwayOperationalCost.SubwayOperationalProfile.UnitSpeedMPH,
             .AverageSpeedRegular = 30, .AverageSpeedExpress = 50})
         Dim sb As New Text.StringBuilder
-        Dim w As XmlWriter = XmlWriter.Create(sb)
-        H.WriteToXML(w, "0")
-        w.Close()
+        Using w = XmlWriter.Create(sb)
+            H.WriteToXML(w, "0")
+        End Using
         Dim doc As New XmlDocument
         doc.LoadXml(sb.ToString)
         Dim R As New MOD_SubwayOperationalCost.SubwayOperationalCostHolder
