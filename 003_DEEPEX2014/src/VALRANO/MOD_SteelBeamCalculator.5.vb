@@ -351,7 +351,8 @@ Partial Module MOD_SteelBeamCalculator
                 End If
 
                 ' Web compression is judged against the wall limit in uniform compression (1.4
-                ' sqrt(E/Fy), or 3.0 sqrt(E/Fy) when composite), and the same lambda is then used for the flexure check.
+                ' sqrt(E/Fy), or 3.0 sqrt(E/Fy) when composite), and the same lambda is then used for
+                ' the flexure check.
                 If lambda <= If(MyS.IsComposite, 3.0, 1.4) * Math.Sqrt(MyS.E / MyS.Fy) Then
                     WebIsCompact = SteelBeam.SteelCompact.Noncompact
                     Text = GREEK_Lamda & " smaller than " & GREEK_Lamda & "r web HSS in compression classified as nonslender, " & RText
