@@ -366,7 +366,8 @@ endOfforEach:
                 savedALign = FRM_RadiusAnalysis.CalculateAllAnglesCalled(Radius, subwayAlign0)
                 If savedALign IsNot Nothing Then ListOfRadiusCleanAlignment.Add(savedALign.Clone(True))
             Next
-            ' The returned alignments are the radius-checked copies of the de-duplicated alignments above.
+            ' The returned alignments are the radius-checked copies of the de-duplicated
+            ' alignments above.
             Return ListOfRadiusCleanAlignment
         End Function
 
