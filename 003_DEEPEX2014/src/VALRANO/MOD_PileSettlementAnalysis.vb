@@ -297,8 +297,8 @@ getout:
                     j = j
                 End Try
             Next
-            NumResults = If(ZtorqueTemp Is Nothing, -1, ZtorqueTemp.GetUpperBound(0))
-            If NumResults < 0 OrElse ZtorqueTemp(NumResults) < Lmax Then
+            ' j is the upper bound of ZtorqueTemp, -1 while no depth is recorded.
+            If j < 0 OrElse ZtorqueTemp(j) < Lmax Then
                 SP.Lfix = Lfix
                 CalculateCapacitiesForTorque(0, DS, P3.HelicalAnchors, P3.Borings(DS.BoringIndex), tempSoils, SP, HA, RES, OptionLimitSVEtoTopOfPile, P3)   'change list parameters only
                 j = j + 1
@@ -308,7 +308,7 @@ getout:
                 RES.FdepthTEN(j) = Array_FindMin(RES.PallGEOtension)
                 RES.TtorqueCalc(j) = CalculateTorqueInstallation(0, P3.HelicalAnchors(SP.Index), DS, RES.StressPoints(0), SP, HA, RES)
             End If
-            NumResults = ZtorqueTemp.GetUpperBound(0)
+            NumResults = j
 
             'Output ready for graphics routine:
             ReDim RES.Ztorque(NumResults)
