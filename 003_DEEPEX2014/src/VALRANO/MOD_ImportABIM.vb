@@ -1634,7 +1634,7 @@ Module MOD_ImportABIM
             For ik = 0 To DS.GetNumberOfWalls()
                 DS.Staging(ik).MyWall.X = Math.Round(DS.Staging(ik).MyWall.X, 3)
             Next
-            For ik = 0 To DS.Staging(0).S.Count - 1
+            For ik = 0 To DS.GetNumberOfStages()
                 Nleft = DS.Staging(0).S(ik).SurfaceL.GetUpperBound(0)
                 ' Each left surface ends exactly at the wall X, and the right surface starts 1
                 ' beyond it. The wall X is rounded to 3 places first so the points match it.
