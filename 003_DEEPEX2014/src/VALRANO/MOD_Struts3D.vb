@@ -204,13 +204,11 @@ Partial Module MOD_Struts3D
         Public Function ReturnDescription(ByRef P3 As Project3D_Deep) As String
 
             On Error GoTo 1
-            ' Types 2 and 3 read their own lists, and other nonzero types read HydraulicStruts. An
-            ' error leaves the result Nothing. Example result: "2x(name)/Fy= 355" followed by the
-            ' unit.
-            If StrutSectionType = 2 Then
-                ReturnDescription = P3.TimberStrutSections(SP_Index).Name
-            ElseIf StrutSectionType = 3 Then
-                ReturnDescription = P3.Slabs(SP_Index).Name
+            ' Types 2 and 3 take their short description, and other nonzero types read
+            ' HydraulicStruts. An error leaves the result Nothing. Example result:
+            ' "2x(name)/Fy= 355" followed by the unit.
+            If StrutSectionType = 2 Or StrutSectionType = 3 Then
+                ReturnDescription = ReturnQuickDescription(P3)
             ElseIf Not StrutSectionType = 0 Then
                 ReturnDescription = P3.HydraulicStruts(SP_Index).Name
             Else
