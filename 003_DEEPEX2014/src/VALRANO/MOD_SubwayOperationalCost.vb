@@ -1093,7 +1093,7 @@ Public Module MOD_SubwayOperationalCost
         ''' <param name="ReportTypeNumber">If set to 1 then amounts are in millions of $</param>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Public Function GenerateTable(ByRef cur1 As String, ByVal ReportTypeNumber As Integer) As String(,)
+        Public Function GenerateTable(ByVal cur1 As String, ByVal ReportTypeNumber As Integer) As String(,)
             Dim col1 As Integer = 1 + Me.Yearly.Count
             Dim heds As Integer = 2
             Dim ColQty As Integer = 10
@@ -1106,8 +1106,7 @@ Public Module MOD_SubwayOperationalCost
             Dim multfactor As Double = 1
 
             Dim ccu As String = cur1
-            ' cur1 is ByRef and takes the " mil." suffix while the headers are built; it is
-            ' restored to ccu before returning.
+            ' cur1 is ByVal, so the " mil." suffix it takes for the headers stays here.
             ' Dividing by 1,000,000 and rounding to two places shows 12,345,678 as 12.35.
             If ReportTypeNumber = 1 Then
                 multfactor = 1000000
@@ -1150,7 +1149,6 @@ Public Module MOD_SubwayOperationalCost
                 _Table(9, c) = CStr(Math.Round(n.OtherOperationalCosts / multfactor, heds))
                 _Table(10, c) = CStr(Math.Round(n.TotalRevenue / multfactor, heds))
             Next
-            cur1 = ccu
             Return _Table
         End Function
         ''' <summary>
