@@ -86,11 +86,7 @@ Partial Module MOD_TiltMeter
             Me.Readings(INITRDG).READ(ixIndex).VALUE = Me.ProcessSensorRawValue(Me.Readings(0), ixIndex, Me.Sensors(ixIndex))
             Me.Readings(INITRDG).READ(iyIndex).VALUE = Me.ProcessSensorRawValue(Me.Readings(0), iyIndex, Me.Sensors(iyIndex))
 
-            ' Reading 0 always gets DELTA 0, even when a custom initial value is used. Later
-            ' readings subtract the custom value instead, so reading 0 and reading 1 can be on
-            ' different baselines.
-            Me.Readings(INITRDG).READ(ixIndex).DELTA = 0
-            Me.Readings(INITRDG).READ(iyIndex).DELTA = 0
+            ' Reading 0 takes its DELTA against the same initial value as later readings.
             Dim xINIVAL As Double
             Dim yINIVAL As Double
             If Me.Sensors(ixIndex).UseCustomInitialValue Then
@@ -103,6 +99,8 @@ Partial Module MOD_TiltMeter
             Else
                 yINIVAL = Me.Readings(INITRDG).READ(iyIndex).VALUE
             End If
+            Me.Readings(INITRDG).READ(ixIndex).DELTA = Me.Readings(INITRDG).READ(ixIndex).VALUE - xINIVAL
+            Me.Readings(INITRDG).READ(iyIndex).DELTA = Me.Readings(INITRDG).READ(iyIndex).VALUE - yINIVAL
             If iTIndex >= 0 Then
                 Me.Readings(INITRDG).READ(iTIndex).VALUE = Me.ProcessSensorRawValue(Me.Readings(0), iTIndex, Me.Sensors(iTIndex))
                 Me.Readings(INITRDG).READ(iTIndex).DELTA = 0
@@ -289,10 +287,11 @@ Partial Module MOD_TiltMeter
             For i As Integer = 0 To iyIndex.Count - 1
                 ind = iyIndex(i)
                 ' With a conversion factor, RAW is parsed by CDbl and passed as a resistance
-                ' together with the equation type. Unlike ProcessSensorRawValue, an empty RAW
-                ' throws here.
+                ' together with the equation type. As in ProcessSensorRawValue, an empty RAW
+                ' counts as 0.
                 If Sensors(ind).UseConversionFactor Then
-                    Dim mydblval As Double = CDbl(Me.Readings(INITRDG).READ(ind).RAW)
+                    Dim mydblval As Double = 0
+                    If Me.Readings(INITRDG).READ(ind).RAW <> "" Then mydblval = CDbl(Me.Readings(INITRDG).READ(ind).RAW)
                     Me.Readings(INITRDG).READ(ind).VALUE = Me.Sensors(ind).ProcessThermistorOhmResistance(mydblval, Me.Sensors(ind).ConversionTypeEquation)
                 Else
                     Me.Readings(INITRDG).READ(ind).VALUE = Me.ProcessSensorRawValue(Me.Readings(INITRDG), ind, Me.Sensors(ind))
@@ -307,7 +306,8 @@ Partial Module MOD_TiltMeter
 
                     If Me.Sensors(ind).UseConversionFactor Then
                         For j As Integer = INITRDG + 1 To Me.Readings.Count - 1
-                            Dim mydblval As Double = CDbl(Me.Readings(j).READ(ind).RAW)
+                            Dim mydblval As Double = 0
+                            If Me.Readings(j).READ(ind).RAW <> "" Then mydblval = CDbl(Me.Readings(j).READ(ind).RAW)
                             Me.Readings(j).READ(ind).VALUE = Me.Sensors(ind).ProcessThermistorOhmResistance(mydblval, Me.Sensors(ind).ConversionTypeEquation)
                             Me.Readings(j).READ(ind).DELTA = Me.Readings(j).READ(ind).VALUE - INIVAL
                         Next
@@ -581,6 +581,9 @@ Partial Module MOD_TiltMeter
                         OTHERINIVAL = Me.Readings(INITRDG).READ(myOTHERREADINDEX).VALUE
                     End If
                 End If
+                Dim OTHERVal0 As Double
+                If myOTHERREADINDEX >= 0 Then OTHERVal0 = Me.Readings(INITRDG).READ(myOTHERREADINDEX).VALUE
+                Me.Readings(INITRDG).READ(ind).VALUE = Me.Sensors(ind).ProcessRawDataBaseOnEquation(Me.Readings(INITRDG).READ(ind).RAW, INIVAL, OTHERVal0, OTHERINIVAL)
 
                 If Me.Readings.Count > INITRDG + 1 Then
                     For j As Integer = INITRDG + 1 To Me.Readings.Count - 1
@@ -608,8 +611,7 @@ Partial Module MOD_TiltMeter
                     FROMSVR.Describe = Me.Sensors.Item(ind).Name & "-" & Me.Sensors.Item(BASEIND).Name
                     FROMSVR.MyMarker = Me.Sensors.Item(ind).MyMarker
                     FROMSVR.MyColor = Me.Sensors.Item(ind).MyColor
-                    ' Reading 0 is included here, but this method never writes reading 0's VALUE
-                    ' for extensometer channels, so that entry uses whatever VALUE already held.
+                    ' Reading 0 is included here, using the VALUE this method computed for it.
                     For j As Integer = 0 To ii
                         FROMSVR.val(j) = Me.Readings(j).READ(ind).VALUE - Me.Readings(j).READ(BASEIND).VALUE
                     Next
