@@ -76,6 +76,7 @@ Public Module MOD_TopoMonitoringDrawing
                             TDET.Add(MyDet)
                             '*********************
                         End If
+                        MyDet.DetectPath.GRP = New GraphicsPath
                         DrawPlanPentagonNoFill(g, Color.FromArgb(a.MyColor), Color.OrangeRed, MyG, MyI, X, Y, MyDet.DetectPath.GRP, MyG.ScaleX, True, a.Name, 0, d)
                     End If
                 Next
@@ -96,6 +97,7 @@ Public Module MOD_TopoMonitoringDrawing
                         TDET.Add(MyDet)
                         '*********************
                     End If
+                    MyDet.DetectPath.GRP = New GraphicsPath
                     DrawPlanPentagonNoFill(g, Color.FromArgb(a.MyColor), Color.OrangeRed, MyG, MyI, X, Y, MyDet.DetectPath.GRP, MyG.ScaleX, True, a.Name, 0)
                 Next
             End If
@@ -169,8 +171,9 @@ Public Module MOD_TopoMonitoringDrawing
             Dim rtxt As Integer = System.Math.Min(r1, 15)
             If rtxt > 2 Then
                 r1 = System.Math.Min(r1, 14)
-                Dim MyF As New Font("Arial", r1, FontStyle.Regular)
-                g.DrawString(TextToDraw, MyF, MyB1, x1 + 3, y1 - r1 - rtxt)
+                Using MyF As New Font("Arial", r1, FontStyle.Regular)
+                    g.DrawString(TextToDraw, MyF, MyB1, x1 + 3, y1 - r1 - rtxt)
+                End Using
             End If
         End Sub
         '*************************************************************************
@@ -233,6 +236,10 @@ Public Module MOD_TopoMonitoringDrawing
             If OptShowText Then
                 MOD_TopoMonitoringDrawing.TopoMonitoringDrawing.DrawScaledText(g, r1, x1, y1, TextToDraw, MyBTXT)
             End If
+            MyBTXT.Dispose()
+            MyB1.Dispose()
+            MyP1.Dispose()
+            GRP2.Dispose()
 
         End Sub
         '*************************************************************************
@@ -502,7 +509,7 @@ Public Module MOD_TopoMonitoringDrawing
                         AX = 0
                         If R1 < 0 Then AX = Math.PI
                         If R1 <> 0 Then
-                            Dim level = System.Math.Min(ScaleDX * R1, MyL)
+                            Dim level = System.Math.Min(Math.Abs(ScaleDX * R1), MyL)
                             Call Draw_Arrow_From(g, 5, X, Y, Math.Abs(level), AX, (Math.Round(R1, IntPoints) & TxMeas), True, Pens.Red, MOD_DrawDeepEX2D.MyFontMedium)
                         End If
 
@@ -656,6 +663,7 @@ Public Module MOD_TopoMonitoringDrawing
                     End If
                 End If
             Next
+            MyPen.Dispose()
         End Sub
 
         Public Shared Function DetectedList(ByRef MyX As Integer, ByRef MyY As Integer, ByRef L As List(Of TopoMeasurementSetDetectionPath)) As List(Of Integer)
