@@ -1237,7 +1237,7 @@ Module MOD_Triaxial
             n0 = e.IndexOf(vbTab, n)
             s2 = e.Substring(n, n0 - n)
             Select Case E1(1)
-                Case 0
+                Case 0 : T.EX_LoadCell = CDbl(s2)
                 Case 1 : T.EX_DCDT = CDbl(s2)
                 Case 2 : T.EX_PorePress = CDbl(s2)
                 Case 3 : T.EX_CellPress = CDbl(s2)
@@ -1270,7 +1270,7 @@ Module MOD_Triaxial
             n0 = e.IndexOf(vbNewLine, n)
             s2 = e.Substring(n, n0 - n)
             Select Case E1(4)
-                Case 0
+                Case 0 : T.EX_LoadCell = CDbl(s2)
                 Case 1 : T.EX_DCDT = CDbl(s2)
                 Case 2 : T.EX_PorePress = CDbl(s2)
                 Case 3 : T.EX_CellPress = CDbl(s2)
@@ -1819,7 +1819,7 @@ Module MOD_Triaxial
 
                     ' find the test minutes
                     A0 = t.TestTime.ToOADate - Readings(0).TestTime.ToOADate
-                    A0 = Math.Round(A0 * 1364.210524, 3)
+                    A0 = Math.Round(A0 * 1440, 3)
 
                     t.TestTimeMin = A0
 
