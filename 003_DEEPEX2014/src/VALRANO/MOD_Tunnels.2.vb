@@ -51,7 +51,7 @@ Partial Module MOD_Tunnels
                     Select Case mo.Type
                         Case TunnelRegionType.PrimaryStructure
 
-                            b = New SolidBrush(Color.LightGray) ' lightgray
+                            b.Color = Color.LightGray ' lightgray
 
                             'get control if active for stage
                             If DrawSegment And mo.DescriptionType <> tTunnelRegionDescription.liningInitial Then
@@ -67,6 +67,7 @@ Partial Module MOD_Tunnels
                                 ' tp must be advanced here because Continue For skips the
                                 ' increment below. tp is the index of mo in Models and is matched
                                 ' against StageParam.ModelArea.
+                                b.Dispose()
                                 tp += 1
                                 Continue For
                             End If
@@ -74,11 +75,11 @@ Partial Module MOD_Tunnels
                         Case TunnelRegionType.Soil
                             ' MatIndex must be a valid index into SL for soil regions.
                             Dim co As Color = Color.FromArgb(SL(mo.MatIndex).Color.A, SL(mo.MatIndex).Color.R, SL(mo.MatIndex).Color.G, SL(mo.MatIndex).Color.B)
-                            b = New SolidBrush(co)
+                            b.Color = co
                         Case TunnelRegionType.Fire
-                            b = New SolidBrush(Color.Crimson)
+                            b.Color = Color.Crimson
                         Case TunnelRegionType.Deactivate
-                            b = New SolidBrush(Color.White)
+                            b.Color = Color.White
 
                             ' Deactivate regions also index SL by MatIndex, so MatIndex must be a
                             ' valid soil index for them too.
@@ -96,7 +97,7 @@ Partial Module MOD_Tunnels
                                             Dim per As Double = StageParam(i).PercentDeactivation / 100
                                             Dim alpha As Integer = per * 200 + 55
                                             co = Color.FromArgb(alpha, 255, 255, 255)
-                                            b = New SolidBrush(co)
+                                            b.Color = co
                                             Exit For
                                         End If
                                     End If
@@ -104,12 +105,13 @@ Partial Module MOD_Tunnels
                             Next
 
                         Case TunnelRegionType.Fill
-                            b = New SolidBrush(Color.Gray)
+                            b.Color = Color.Gray
                     End Select
 
                 End If
 
                 mo.Draw(g, MyN, MyG, Xo, Yo, b)
+                b.Dispose()
                 tp += 1
             Next
 
@@ -279,7 +281,7 @@ Partial Module MOD_Tunnels
                     If Np(0).id = Np(Np.Count - 1).id Then
                         'closed shape
                         theta1 = Math.Atan2(Np(i).y - Np(i - 1).y, Np(i).x - Np(i - 1).x)
-                        theta2 = Math.Atan2(Np(0).y - Np(i + 1).y, Np(0).x - Np(i + 1).x)
+                        theta2 = Math.Atan2(Np(1).y - Np(i + 1).y, Np(1).x - Np(i + 1).x)
 
 
                     Else
@@ -321,16 +323,18 @@ Partial Module MOD_Tunnels
                 y2 = CInt(y2 - ll * pressure * Math.Cos((theta + theta2 + r2b) / 2))
 
                 g.DrawLine(wall, x1, y1, x2, y2)
-                If i > 1 Then
+                If i > 0 Then
                     g.DrawLine(wall, x3, y3, x1, y1)
                 End If
                 ' x3,y3 keep the previous segment's offset end point so consecutive offset lines
-                ' can be joined. They are only used from i = 2 on.
+                ' can be joined. They are only used from i = 1 on.
                 x3 = x2
                 y3 = y2
 
 
             Next
+            wall.Dispose()
+            MyBrush.Dispose()
         End Sub
 
         ''' <summary>
