@@ -120,6 +120,9 @@ Partial Module MOD_Tunnels
             For Each w As PerimeterLine In Cuts
                 w.ModifyUnits(U, DoRound)
             Next
+            If CenterLine IsNot Nothing Then
+                CenterLine.ModifyUnits(U, DoRound)
+            End If
         End Sub
         Public Function Clone() As TunnelModelRegion
             Dim C As New TunnelModelRegion
@@ -379,13 +382,13 @@ Partial Module MOD_Tunnels
             ' An inactive region is drawn only as a dashed dark gray outline and is not filled.
             Dim MyPen As Pen = New Pen(Color.Black)
             If Not Me.IsActive(MyN) Then
-                MyPen = New Pen(Color.DarkGray)
+                MyPen.Color = Color.DarkGray
                 MyPen.DashStyle = Drawing2D.DashStyle.Dash
 
             End If
 
 
-            Dim MyGP As New Drawing2D.GraphicsPath
+            Dim MyGP As Drawing2D.GraphicsPath
             Dim MyGP2 As New List(Of Drawing2D.GraphicsPath)
 
             MyGP = outer.GenerateGraphicsPath(MyG, xo, yo)
@@ -402,6 +405,7 @@ Partial Module MOD_Tunnels
                 mypath2 = New System.Drawing.Drawing2D.GraphicsPath
                 mypath2.AddPath(MyGP2(MyGP2.Count - 1), False)
                 region1.Exclude(mypath2)
+                mypath2.Dispose()
             Next
             If Me.IsActive(MyN) Then g.FillRegion(MyB, region1)
 
@@ -409,9 +413,13 @@ Partial Module MOD_Tunnels
             g.DrawPath(MyPen, MyGP)
             For Each w As Drawing2D.GraphicsPath In MyGP2
                 g.DrawPath(MyPen, w)
+                w.Dispose()
             Next
+            MyGP.Dispose()
+            ReG.Dispose()
+            MyPen.Dispose()
             ' The filled region, with cuts excluded, is kept in DP.REG after drawing.
-            Me.DP.REG = New Region
+            If Me.DP.REG IsNot Nothing Then Me.DP.REG.Dispose()
             Me.DP.REG = region1
 
         End Sub
@@ -475,6 +483,9 @@ Partial Module MOD_Tunnels
             For Each w As PerimeterLine In Me.Cuts
                 w.Move(DX, DZ)
             Next
+            If Me.CenterLine IsNot Nothing Then
+                Me.CenterLine.Move(DX, DZ)
+            End If
         End Sub
         ''' <summary>
         ''' Returns nSTMAX + 1 entries, where entry i is true when stage i is active.
@@ -502,6 +513,7 @@ Partial Module MOD_Tunnels
                 n = w
                 C.pt.Add(n)
             Next
+            C.isopen = isopen
             Return C
         End Function
 
