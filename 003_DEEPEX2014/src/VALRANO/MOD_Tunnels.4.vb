@@ -74,8 +74,8 @@ Partial Module MOD_Tunnels
             Next
         End Sub
         Public Function GenerateGraphicsPath(ByRef MyG As GraphSetting, ByRef xo As Integer, ByRef yo As Integer) As GraphicsPath
-            Dim gp As New GraphicsPath
             If pt.Count < 1 Then Return Nothing
+            Dim gp As New GraphicsPath
             Dim i As Integer
             Dim nP As Integer = pt.Count - 1
             Dim P(nP) As PointF
@@ -249,7 +249,7 @@ Partial Module MOD_Tunnels
             ' Order matters: scale and rotate while the section still sits at its own origin, then
             ' move it to nC. Translating first would rotate it about the wrong point.
             SetFrom2Dsection(P, 0)
-            ScaleXY(SCLX, SCLY)
+            Scale(SCLX, 1, SCLY)
             Dim DN As Double = Math.Sqrt(DIR.x ^ 2 + DIR.y ^ 2)
             If DN <> 0 Then
                 ' Subtracting 2π does not change the rotation. A zero DIR skips rotation
@@ -269,6 +269,8 @@ Partial Module MOD_Tunnels
             If PT.Count = 0 Then Exit Sub
             minv = PT(0).Z
             maxv = PT(0).Z
+            iYMAX = 0
+            iYMIN = 0
             For i = 0 To PT.Count - 1
                 If PT(i).Z > maxv Then
                     iYMAX = i
@@ -425,6 +427,7 @@ Partial Module MOD_Tunnels
             per.RotateInPlan(2 * PI - ag, N1)
             Dim A As Double = Region_AreaXZ(per.PT, True)
             Dim Cg As Double
+            ' Region_Area_Centroid_XZ puts the centroid's X in Cg and its Z (the elevation) in A.
             Region_Area_Centroid_XZ(per.PT, Cg, A)
             Return A
         End Function
