@@ -380,10 +380,10 @@ Partial Module MOD_Tunnels
                             ' An entry is added only at the start of an active run, so consecutive
                             ' active stages give a single excavation entry. Inactive states never
                             ' add an entry for a cut.
-                            If ISACTIVE Then AddExcavationStage(TrueStage, e, False, UseVolLoss, InternalPress, SetInternalPressure, VolLoss)
+                            If ISACTIVE Then AddExcavationStage(TrueStage, e, False, SetInternalPressure, InternalPress, UseVolLoss, VolLoss)
                         Else
                             If ISACTIVE Then ' PREV CALL STAGE INACTIVE ADD
-                                If IsActiveList(i - 1) = False Then AddExcavationStage(TrueStage, e, False, UseVolLoss, InternalPress, SetInternalPressure, VolLoss)
+                                If IsActiveList(i - 1) = False Then AddExcavationStage(TrueStage, e, False, SetInternalPressure, InternalPress, UseVolLoss, VolLoss)
                             Else 'IF PREV STAGE WAS ACTIVE AND NOW INACTIVE.. NO NEED TO ADD
                                 If IsActiveList(i - 1) = True Then
 
@@ -393,7 +393,7 @@ Partial Module MOD_Tunnels
                     Else
                         If ISACTIVE <> p.ReturnIsActiveState(IsCut) Then
                             If ISACTIVE Then 'add
-                                AddExcavationStage(TrueStage, e, False, UseVolLoss, InternalPress, SetInternalPressure, VolLoss)
+                                AddExcavationStage(TrueStage, e, False, SetInternalPressure, InternalPress, UseVolLoss, VolLoss)
                             Else 'did not check state inactive
                             End If
                         Else ' already have state
@@ -534,12 +534,13 @@ Partial Module MOD_Tunnels
         End Function
         Public Sub RotateAndScaleToDirection(ByVal AngleRAD As Double, ByRef mSCALE As Double, ByRef NodeREF As MOD_RC_Slab.Node3D)
             ' The rotation is the difference from the outer's current plan angle, so repeating the
-            ' same AngleRAD rotates nothing further. Cuts turn by that same change.
+            ' same AngleRAD rotates nothing further. Cuts and the centre line turn by that same change.
             Dim AngleChangeRad As Double = AngleRAD - outer.PER.ReturnAngleXY
             outer.PER.RotateInPlan(AngleChangeRad, NodeREF)
             For Each k In Cuts
                 k.PER.RotateInPlan(AngleChangeRad, NodeREF)
             Next
+            If Me.LiningCenterLine IsNot Nothing Then LiningCenterLine.RotateInPlan(AngleChangeRad, NodeREF)
             'SCALE IF NEEDS
             If mSCALE <> 1 Then Me.Resize(mSCALE, 1, NodeREF)
         End Sub
