@@ -231,15 +231,18 @@ Partial Module MOD_WaleBeams
         End Function
         Public Function OptimizeWalerSupport(ByRef DS() As DesignSection, ByRef nDES As Integer, ByRef iSP As Integer, ByRef P3 As Project3D_Deep) As Boolean
             'performs check of waler beams 
-            On Error Resume Next
+            On Error GoTo WalerFailed
             Dim MyS As Integer
-            Dim nCrit, iCrit As Integer   ' find most critical stage 
+            Dim nCrit As Integer = nDES, iCrit As Integer = iSP   ' find most critical stage 
             WaleSupports(0).IdentifyCriticalWalerSupport(DS, nDES, iSP, nCrit, iCrit)
             ' The section comes from the calling support's wale entry, but it is sized for the
             ' critical support found above, which may sit in another design section. The steel
             ' code is still taken from the caller's design section.
             MyS = WaleSupports(DS(nDES).Supports(iSP).Index).SectionIndex
             WaleSupports(0).OptimizeSupport(DS(nCrit).Supports(iCrit), iSP, P3.WaleSections(MyS), DS(nCrit), False, nCrit, SteelCodes(DS(nDES).SteelCodeIndex), P3)
+            Return True
+WalerFailed:
+            OptimizeWalerSupport = False
         End Function
         Public Sub OptimizeSupport(ByRef SP As Support, ByRef n As Integer, ByRef WS As WaleSection, ByRef DS As DesignSection, ByRef OptAskToContinueB As Boolean, ByRef nDES As Integer, ByRef MyC As Steel_Code, ByRef P3 As Project3D_Deep)
             'optimize the selcted support 
@@ -314,7 +317,7 @@ Partial Module MOD_WaleBeams
                         ' At least two legs, more when the width allows one per stirrup spacing.
                         ' For example, Bf = 24 and Sv = 6 give Int(4) = 4 legs.
                         WS.SL.N_stirrup_legs = Math.Max(WS.SL.N_stirrup_legs, Int(WS.SL.Bf / WS.SL.Sv))
-                        If CSR.OptimizeConcreteSection(WS.SL, False, ConcreteCodes(DS.ConcCodeIndex), DS.ConcCodeIndex, False, DS.ProjectInfo, L, False, XF, MyL, DS.DEEP_RED.SLB_MinBar.D, DS.DEEP_RED.SLB_MaxBar.D, P3.RebarSteel, P3.Concrete, str, DS.SizeStandard, True, True, WS.SL.N_stirrup_legs, -1, -1, False) = False Then
+                        If CSR.OptimizeConcreteSection(WS.SL, False, ConcreteCodes(DS.ConcCodeIndex), DS.ConcCodeIndex, False, DS.ProjectInfo, WaleSupports(SP.Index).L, False, XF, MyL, DS.DEEP_RED.SLB_MinBar.D, DS.DEEP_RED.SLB_MaxBar.D, P3.RebarSteel, P3.Concrete, str, DS.SizeStandard, True, True, WS.SL.N_stirrup_legs, -1, -1, False) = False Then
                             str = "Solver failed to optimize concrete waler section for support " & n & vbNewLine
                             str = str & "Try changing support data manually" & vbNewLine
                             ' Messages appear only when OptAskToContinueB is set; otherwise the
