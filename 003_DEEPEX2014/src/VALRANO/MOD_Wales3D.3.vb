@@ -30,24 +30,29 @@ Partial Module MOD_Wales3D
             If AddToExistingLoad = False Then
                 For cnt = 0 To FXtotal.GetUpperBound(0)
                     Dim fpTH As WalerFixityHelper = fixPT(cnt)
+                    Dim N_RESET As New List(Of Integer)
+                    N_RESET.Add(fpTH.N_SP)
+                    If fpTH.n_SP_common.Count > 0 Then N_RESET.AddRange(fpTH.N_SP_Common)
+                    For Each i As Integer In N_RESET
                     Select Case fpTH.typ3
                         Case 0 'STRUT
                             Select Case fpTH.MySD
                                 Case 0
-                                    S3(fpTH.N_SP).MySupport.FxST(MyN) = 0
+                                    S3(i).MySupport.FxST(MyN) = 0
                                 Case 1
-                                    S3(fpTH.N_SP).MySupport.FxEND(MyN) = 0
+                                    S3(i).MySupport.FxEND(MyN) = 0
                             End Select
                         Case 1 'ANCHOR
 
                             Select Case fpTH.MySD
                                 Case 0
-                                    A3(fpTH.N_SP).MySupport.FxST(MyN) = 0
+                                    A3(i).MySupport.FxST(MyN) = 0
                                 Case 1
 
                             End Select
                         Case 2 'WALER
                     End Select
+                    Next
 
                 Next
 
@@ -182,7 +187,7 @@ Partial Module MOD_Wales3D
                         SUPPORT_NODAL_LOAD = S3(STRUT_N_ARRAY(K)).MySupport.Fx(IstOFS)
 
 
-                        SUPPORT_NODAL_LOAD = SUPPORT_NODAL_LOAD * Math.Abs(Math.Cos(WALER_ANGLE - ST_AngleZ))
+                        SUPPORT_NODAL_LOAD = SUPPORT_NODAL_LOAD * Math.Abs(Math.Cos(RAD(WALER_ANGLE) - ST_AngleZ))
 
                         ' Mode 1 keeps only the friction part. With deltaInterface = 30 degrees,
                         ' tan = 0.577, so a load of 100 becomes 57.7.
@@ -432,7 +437,7 @@ Partial Module MOD_Wales3D
             End If
 
             ' START
-            If StartWalerIndex >= 0 And StartWalerIndex <> MyIndex And StartWalerIndex <> axExtensionStIndex Then
+            If StartWalerIndex >= 0 And StartWalerIndex <> MyIndex Then
 
                 ' axIndex = W3 waler INDEX
                 axIndex = StartWalerIndex
