@@ -646,8 +646,9 @@ Partial Module MOD_Wales3D
                             ' J is taken as sqrt(Ixx^2 + Iyy^2). For example, Ixx = 3 and Iyy = 4
                             ' give J = 5.
                             J = Math.Sqrt(Ixx ^ 2 + Iyy ^ 2)
-                            ' Poisson's ratio is not read from the concrete here. The value passed
-                            ' in is kept and replaced by 0.15 only if it is 0 or less.
+                            ' Poisson's ratio is read from the concrete and replaced by 0.15 only
+                            ' if it is 0 or less.
+                            v = P3.Concrete(P3.WaleSections(WL_Index).ConcMatIndex).v
                             If v <= 0 Then v = 0.15
                     End Select
 
