@@ -433,7 +433,7 @@ L0:
             If A3 IsNot Nothing Then
                 For i = 0 To A3.GetUpperBound(0)
                     If A3(i).UseWale1 Then If A3(i).WS_Index1 > iWale Then A3(i).WS_Index1 += 1
-                    If A3(i).UseWale1 Then If A3(i).WS_Index2 > iWale Then A3(i).WS_Index2 += 1
+                    If A3(i).UseWale2 Then If A3(i).WS_Index2 > iWale Then A3(i).WS_Index2 += 1
                 Next
             End If
         End Sub
