@@ -41,6 +41,7 @@ Partial Module MOD_Walls
         ' the check. Ly and Lb are zero.
         BL.Kx = 1 : BL.Ky = 1 : BL.CmX = 1 : BL.CmY = 1 : BL.Cb = 1 : BL.AnA = 90 : BL.AnB = 0
         BL.Lx = LuXL : BL.Ly = 0 : BL.Lb = 0
+        BL.IsEQK = DS.IsSeismic(nCritL)
         Dim TempCode As New General_SoilCode
         ' The allowable overstress for this check comes from the first entry of the soil code of
         ' the left critical stage.
@@ -185,21 +186,21 @@ Partial Module MOD_Walls
         ' call.
         If CheckL And CheckR Then
             If BL.StressCheck > BR.StressCheck Then
-                iOK = Redesign_WallSlab_Bottom(Temp_Concrete, LR.Mx, LR.P, FL, LuXL, Rebars, MyR.SLB_Smin, MyR.SLB_Smax, MyR.SLB_DS, MyR.WL_SLW_Increase, MyR.WL_SLW_Dmax, MyR.WL_SP_Dminus, MyI, P3.Concrete, P3)
-                iOK = Redesign_WallSlab_Top(Temp_Concrete, LL.Mx, LL.P, FR, LuXR, Rebars, MyR.SLB_Smin, MyR.SLB_Smax, MyR.SLB_DS, MyR.WL_SLW_Increase, MyR.WL_SLW_Dmax, MyR.WL_SP_Dminus, MyI, P3.Concrete, P3)
+                iOK = Redesign_WallSlab_Bottom(Temp_Concrete, LR.Mx, LR.P, FR, LuXR, Rebars, MyR.SLB_Smin, MyR.SLB_Smax, MyR.SLB_DS, MyR.WL_SLW_Increase, MyR.WL_SLW_Dmax, MyR.WL_SP_Dminus, MyI, P3.Concrete, P3)
+                iOK = Redesign_WallSlab_Top(Temp_Concrete, LL.Mx, LL.P, FL, LuXL, Rebars, MyR.SLB_Smin, MyR.SLB_Smax, MyR.SLB_DS, MyR.WL_SLW_Increase, MyR.WL_SLW_Dmax, MyR.WL_SP_Dminus, MyI, P3.Concrete, P3)
             Else
-                iOK = Redesign_WallSlab_Top(Temp_Concrete, LL.Mx, LL.P, FR, LuXR, Rebars, MyR.SLB_Smin, MyR.SLB_Smax, MyR.SLB_DS, MyR.WL_SLW_Increase, MyR.WL_SLW_Dmax, MyR.WL_SP_Dminus, MyI, P3.Concrete, P3)
-                iOK = Redesign_WallSlab_Bottom(Temp_Concrete, LR.Mx, LR.P, FL, LuXL, Rebars, MyR.SLB_Smin, MyR.SLB_Smax, MyR.SLB_DS, MyR.WL_SLW_Increase, MyR.WL_SLW_Dmax, MyR.WL_SP_Dminus, MyI, P3.Concrete, P3)
+                iOK = Redesign_WallSlab_Top(Temp_Concrete, LL.Mx, LL.P, FL, LuXL, Rebars, MyR.SLB_Smin, MyR.SLB_Smax, MyR.SLB_DS, MyR.WL_SLW_Increase, MyR.WL_SLW_Dmax, MyR.WL_SP_Dminus, MyI, P3.Concrete, P3)
+                iOK = Redesign_WallSlab_Bottom(Temp_Concrete, LR.Mx, LR.P, FR, LuXR, Rebars, MyR.SLB_Smin, MyR.SLB_Smax, MyR.SLB_DS, MyR.WL_SLW_Increase, MyR.WL_SLW_Dmax, MyR.WL_SP_Dminus, MyI, P3.Concrete, P3)
             End If
         Else
             ' This branch is reached when either stress check is unavailable. The larger absolute
             ' moment then decides the order, in the same way as the stress checks above.
             If LL.Mx > LR.Mx Then
-                iOK = Redesign_WallSlab_Bottom(Temp_Concrete, LR.Mx, LR.P, FL, LuXL, Rebars, MyR.SLB_Smin, MyR.SLB_Smax, MyR.SLB_DS, MyR.WL_SLW_Increase, MyR.WL_SLW_Dmax, MyR.WL_SP_Dminus, MyI, P3.Concrete, P3)
-                iOK = Redesign_WallSlab_Top(Temp_Concrete, LL.Mx, LL.P, FR, LuXR, Rebars, MyR.SLB_Smin, MyR.SLB_Smax, MyR.SLB_DS, MyR.WL_SLW_Increase, MyR.WL_SLW_Dmax, MyR.WL_SP_Dminus, MyI, P3.Concrete, P3)
+                iOK = Redesign_WallSlab_Bottom(Temp_Concrete, LR.Mx, LR.P, FR, LuXR, Rebars, MyR.SLB_Smin, MyR.SLB_Smax, MyR.SLB_DS, MyR.WL_SLW_Increase, MyR.WL_SLW_Dmax, MyR.WL_SP_Dminus, MyI, P3.Concrete, P3)
+                iOK = Redesign_WallSlab_Top(Temp_Concrete, LL.Mx, LL.P, FL, LuXL, Rebars, MyR.SLB_Smin, MyR.SLB_Smax, MyR.SLB_DS, MyR.WL_SLW_Increase, MyR.WL_SLW_Dmax, MyR.WL_SP_Dminus, MyI, P3.Concrete, P3)
             Else
-                iOK = Redesign_WallSlab_Top(Temp_Concrete, LL.Mx, LL.P, FR, LuXR, Rebars, MyR.SLB_Smin, MyR.SLB_Smax, MyR.SLB_DS, MyR.WL_SLW_Increase, MyR.WL_SLW_Dmax, MyR.WL_SP_Dminus, MyI, P3.Concrete, P3)
-                iOK = Redesign_WallSlab_Bottom(Temp_Concrete, LR.Mx, LR.P, FL, LuXL, Rebars, MyR.SLB_Smin, MyR.SLB_Smax, MyR.SLB_DS, MyR.WL_SLW_Increase, MyR.WL_SLW_Dmax, MyR.WL_SP_Dminus, MyI, P3.Concrete, P3)
+                iOK = Redesign_WallSlab_Top(Temp_Concrete, LL.Mx, LL.P, FL, LuXL, Rebars, MyR.SLB_Smin, MyR.SLB_Smax, MyR.SLB_DS, MyR.WL_SLW_Increase, MyR.WL_SLW_Dmax, MyR.WL_SP_Dminus, MyI, P3.Concrete, P3)
+                iOK = Redesign_WallSlab_Bottom(Temp_Concrete, LR.Mx, LR.P, FR, LuXR, Rebars, MyR.SLB_Smin, MyR.SLB_Smax, MyR.SLB_DS, MyR.WL_SLW_Increase, MyR.WL_SLW_Dmax, MyR.WL_SP_Dminus, MyI, P3.Concrete, P3)
             End If
         End If
         If iOK = True Then
