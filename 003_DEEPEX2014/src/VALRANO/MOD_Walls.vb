@@ -94,7 +94,7 @@ Partial Module MOD_Walls
             TotalStr &= "    x3 = + s1/2 = " & Round(x3, 3) & DS.ProjectInfo.UnitL & ", y3= - Beam.D/2 = " & Round(y3, 3) & DS.ProjectInfo.UnitL
             If MyScratch IsNot Nothing Then MyScratch.WriteMSG(TotalStr)
         Else
-            y1 = -MyW.W * 0.5 * Sin(tempO) * DS.ProjectInfo.ConvDX            'point 1 on inside flange, y coordinate
+            y1 = -MyW.W * 0.5 * Sin(tempO)            'point 1 on inside flange, y coordinate
             y2 = 0          'point 2 on inside flange, y coordinate
             y3 = y1
             y2 = y1 / 2
@@ -139,7 +139,7 @@ Partial Module MOD_Walls
         'Compute the radius of arch outer edge from the pile intersection point:
         A1 = Sqrt((XIN - CHx) ^ 2 + (YIN - CHy) ^ 2)
 
-        TotalStr &= "   Outside arch radius from pile intersects Ro.2 = ((D cos(a) - Xc) ^ 2 + (D sin(a) - Yc) ^ 2)^1/2 = " & Round(A1, 3) & DS.ProjectInfo.UnitL
+        TotalStr = "   Outside arch radius from pile intersects Ro.2 = ((D cos(a) - Xc) ^ 2 + (D sin(a) - Yc) ^ 2)^1/2 = " & Round(A1, 3) & DS.ProjectInfo.UnitL & vbCrLf
 
 
         ' The outer radius may not pass the pile intersection point, so the arch thickness is
