@@ -197,6 +197,7 @@ Partial Module MOD_Warnings
                     If LaunchFormB = True Then
                         Dim FRM_PRESSCALC As New SoilData(W.DSindex, W.Index, True)
                         FRM_PRESSCALC.ShowDialog()
+                        FRM_PRESSCALC.Dispose()
                     End If
 
 
@@ -207,6 +208,7 @@ Partial Module MOD_Warnings
                     If LaunchFormB = True Then
                         Dim FRM_PRESSCALC As New SoilData(W.DSindex, W.Index, True)
                         FRM_PRESSCALC.ShowDialog()
+                        FRM_PRESSCALC.Dispose()
                     End If
 
 
@@ -216,6 +218,7 @@ Partial Module MOD_Warnings
                     If LaunchFormB = True Then
                         Dim FRM_PRESSCALC As New SoilData(W.DSindex, W.Index, True)
                         FRM_PRESSCALC.ShowDialog()
+                        FRM_PRESSCALC.Dispose()
                     End If
 
                     W.IsResolved = True
@@ -225,6 +228,7 @@ Partial Module MOD_Warnings
                     If LaunchFormB = True Then
                         Dim FRM_PRESSCALC As New SoilData(W.DSindex, W.Index, True)
                         FRM_PRESSCALC.ShowDialog()
+                        FRM_PRESSCALC.Dispose()
                     End If
 
                     W.IsResolved = True
@@ -236,6 +240,7 @@ Partial Module MOD_Warnings
                     If LaunchFormB = True Then
                         Dim FRM_PRESSCALC As New SoilData(W.DSindex, W.Index, True)
                         FRM_PRESSCALC.ShowDialog()
+                        FRM_PRESSCALC.Dispose()
                     End If
 
 
@@ -247,6 +252,7 @@ Partial Module MOD_Warnings
                     If LaunchFormB = True Then
                         Dim FRM_PRESSCALC As New SoilData(W.DSindex, W.Index, True)
                         FRM_PRESSCALC.ShowDialog()
+                        FRM_PRESSCALC.Dispose()
                     End If
 
 
@@ -258,6 +264,7 @@ Partial Module MOD_Warnings
                     If LaunchFormB = True Then
                         Dim FRM_PRESSCALC As New SoilData(W.DSindex, W.Index, True)
                         FRM_PRESSCALC.ShowDialog()
+                        FRM_PRESSCALC.Dispose()
                     End If
 
 
@@ -269,6 +276,7 @@ Partial Module MOD_Warnings
                     If LaunchFormB = True Then
                         Dim FRM_PRESSCALC As New SoilData(W.DSindex, W.Index, True)
                         FRM_PRESSCALC.ShowDialog()
+                        FRM_PRESSCALC.Dispose()
                     End If
 
                     W.IsResolved = True
@@ -278,6 +286,7 @@ Partial Module MOD_Warnings
                     If LaunchFormB = True Then
                         Dim FRM_PRESSCALC As New SoilData(W.DSindex, W.Index, True)
                         FRM_PRESSCALC.ShowDialog()
+                        FRM_PRESSCALC.Dispose()
                     End If
 
                     W.IsResolved = True
@@ -291,6 +300,8 @@ Partial Module MOD_Warnings
 
                     If LaunchFormB = True Then
                         Dim FRM_PRESSCALC As New SoilData(W.DSindex, W.Index, True)
+                        FRM_PRESSCALC.ShowDialog()
+                        FRM_PRESSCALC.Dispose()
 
                     End If
 
@@ -303,6 +314,8 @@ Partial Module MOD_Warnings
 
                     If LaunchFormB = True Then
                         Dim FRM_PRESSCALC As New SoilData(W.DSindex, W.Index, True)
+                        FRM_PRESSCALC.ShowDialog()
+                        FRM_PRESSCALC.Dispose()
 
                     End If
 
@@ -316,6 +329,8 @@ Partial Module MOD_Warnings
 
                     If LaunchFormB = True Then
                         Dim FRM_PRESSCALC As New SoilData(W.DSindex, W.Index, True)
+                        FRM_PRESSCALC.ShowDialog()
+                        FRM_PRESSCALC.Dispose()
 
                     End If
 
@@ -330,6 +345,7 @@ Partial Module MOD_Warnings
                     If LaunchFormB = True Then
                         Dim FRM_PRESSCALC As New SoilData(W.DSindex, W.Index, True)
                         FRM_PRESSCALC.ShowDialog()
+                        FRM_PRESSCALC.Dispose()
 
 
                     End If
@@ -343,6 +359,8 @@ Partial Module MOD_Warnings
 
                     If LaunchFormB = True Then
                         Dim FRM_PRESSCALC As New SoilData(W.DSindex, W.Index, True)
+                        FRM_PRESSCALC.ShowDialog()
+                        FRM_PRESSCALC.Dispose()
 
                     End If
 
@@ -357,6 +375,7 @@ Partial Module MOD_Warnings
                     If LaunchFormB = True Then
                         Dim FRM_PRESSCALC As New SoilData(W.DSindex, W.Index, True)
                         FRM_PRESSCALC.ShowDialog()
+                        FRM_PRESSCALC.Dispose()
                     End If
 
                     W.IsResolved = True
@@ -367,6 +386,7 @@ Partial Module MOD_Warnings
                     If LaunchFormB = True Then
                         Dim FRM_PRESSCALC As New SoilData(W.DSindex, W.Index, True)
                         FRM_PRESSCALC.ShowDialog()
+                        FRM_PRESSCALC.Dispose()
                     End If
 
                     W.IsResolved = True
@@ -377,6 +397,7 @@ Partial Module MOD_Warnings
                     If LaunchFormB = True Then
                         Dim FRM_PRESSCALC As New SoilData(W.DSindex, W.Index, True)
                         FRM_PRESSCALC.ShowDialog()
+                        FRM_PRESSCALC.Dispose()
                     End If
 
                     W.IsResolved = True
@@ -388,6 +409,7 @@ Partial Module MOD_Warnings
                     If LaunchFormB = True Then
                         Dim FRM_PRESSCALC As New SoilData(W.DSindex, W.Index, True)
                         FRM_PRESSCALC.ShowDialog()
+                        FRM_PRESSCALC.Dispose()
                     End If
 
                     W.IsResolved = True
@@ -397,6 +419,8 @@ Partial Module MOD_Warnings
 
                     If LaunchFormB = True Then
                         Dim FRM_PRESSCALC As New SoilData(W.DSindex, W.Index, True)
+                        FRM_PRESSCALC.ShowDialog()
+                        FRM_PRESSCALC.Dispose()
 
                     End If
 
@@ -409,6 +433,7 @@ Partial Module MOD_Warnings
                     If LaunchFormB = True Then
                         Dim FRM_PRESSCALC As New SoilData(W.DSindex, W.Index, True)
                         FRM_PRESSCALC.ShowDialog()
+                        FRM_PRESSCALC.Dispose()
                     End If
 
 
@@ -420,6 +445,7 @@ Partial Module MOD_Warnings
                     If LaunchFormB = True Then
                         Dim FRM_PRESSCALC As New SoilData(W.DSindex, W.Index, True)
                         FRM_PRESSCALC.ShowDialog()
+                        FRM_PRESSCALC.Dispose()
                     End If
 
                     W.IsResolved = True
@@ -429,6 +455,8 @@ Partial Module MOD_Warnings
 
                     If LaunchFormB = True Then
                         Dim FRM_PRESSCALC As New SoilData(W.DSindex, W.Index, True)
+                        FRM_PRESSCALC.ShowDialog()
+                        FRM_PRESSCALC.Dispose()
 
                     End If
 
@@ -441,6 +469,7 @@ Partial Module MOD_Warnings
                     If LaunchFormB = True Then
                         Dim FRM_PRESSCALC As New SoilData(W.DSindex, W.Index, True)
                         FRM_PRESSCALC.ShowDialog()
+                        FRM_PRESSCALC.Dispose()
                     End If
 
 
@@ -454,6 +483,7 @@ Partial Module MOD_Warnings
                     If LaunchFormB = True Then
                         Dim FRM_PRESSCALC As New SoilData(W.DSindex, W.Index, True)
                         FRM_PRESSCALC.ShowDialog()
+                        FRM_PRESSCALC.Dispose()
                     End If
 
                     W.IsResolved = True
@@ -466,6 +496,7 @@ Partial Module MOD_Warnings
                     If LaunchFormB = True Then
                         Dim FRM_PRESSCALC As New SoilData(W.DSindex, W.Index, True)
                         FRM_PRESSCALC.ShowDialog()
+                        FRM_PRESSCALC.Dispose()
                     End If
 
                     W.IsResolved = True
@@ -475,6 +506,7 @@ Partial Module MOD_Warnings
                     If LaunchFormB = True Then
                         Dim FRM_PRESSCALC As New SoilData(W.DSindex, W.Index, True)
                         FRM_PRESSCALC.ShowDialog()
+                        FRM_PRESSCALC.Dispose()
                     End If
 
                     W.IsResolved = True
@@ -770,6 +802,8 @@ Partial Module MOD_Warnings
 
                     If LaunchFormB = True Then
                         Dim FRM_PRESSCALC As New SoilData(W.DSindex, W.Index, True)
+                        FRM_PRESSCALC.ShowDialog()
+                        FRM_PRESSCALC.Dispose()
                     End If
 
 
@@ -780,6 +814,7 @@ Partial Module MOD_Warnings
                     If LaunchFormB = True Then
                         Dim FRM_PRESSCALC As New SoilData(W.DSindex, W.Index, True)
                         FRM_PRESSCALC.ShowDialog()
+                        FRM_PRESSCALC.Dispose()
 
 
                     End If
@@ -792,6 +827,7 @@ Partial Module MOD_Warnings
                     If LaunchFormB = True Then
                         Dim FRM_PRESSCALC As New SoilData(W.DSindex, W.Index, True)
                         FRM_PRESSCALC.ShowDialog()
+                        FRM_PRESSCALC.Dispose()
                     End If
 
 
@@ -803,6 +839,7 @@ Partial Module MOD_Warnings
                     If LaunchFormB = True Then
                         Dim FRM_PRESSCALC As New SoilData(W.DSindex, W.Index, True)
                         FRM_PRESSCALC.ShowDialog()
+                        FRM_PRESSCALC.Dispose()
                     End If
 
 
