@@ -443,14 +443,14 @@ Partial Module MOD_WavePressures
                     Dim xWaveDistance = runupX - ProjectWLY
                     ' Wave from left - draw from surface edge (left) to runup (right)
                     runupPoints.Add(New Dpoint With {.X = ST.SurfaceL(0).X, .Y = ELWL})                                     ' Surface edge
+
+                    ' Water level
+                    runupPoints.Add(New Dpoint With {.X = ProjectWLY, .Y = ELWL})
                     ' From the left, the quarter points rise 0.15, 0.4 and 0.85 of the rise above
                     ' still water, measured from the crossing X.
                     runupPoints.Add(New Dpoint With {.X = ProjectWLY + 0.25 * xWaveDistance, .Y = ELWL + 0.15 * WaveHeight})          ' Low height
                     runupPoints.Add(New Dpoint With {.X = ProjectWLY + 0.5 * xWaveDistance, .Y = ELWL + 0.4 * WaveHeight})
                     runupPoints.Add(New Dpoint With {.X = ProjectWLY + 0.75 * xWaveDistance, .Y = ELWL + 0.85 * WaveHeight})
-
-                    ' Water level
-                    runupPoints.Add(New Dpoint With {.X = ProjectWLY, .Y = ELWL})
 
                     ' Full height at runup (end)
                     runupPoints.Add(New Dpoint With {.X = runupX, .Y = runupY})
