@@ -427,8 +427,19 @@ Module MOD_Wizard2D
 
             Dim ELnew As Double
             Dim ELprop As Double
-            Dim iSPT As Integer
+            Dim iSPT As Integer = -1
             Dim ELtop As Double
+            ' Takes the support with the largest Z among the original ones.
+            If nSP1 >= 0 Then
+                ELtop = DS.Supports(0).Z
+                iSPT = 0
+                For n = 0 To nSP1
+                    If DS.Supports(n).Z > ELtop Then
+                        ELtop = DS.Supports(n).Z
+                        iSPT = n
+                    End If
+                Next
+            End If
             Dim ELbot As Double = ELL(0)
             DS.AddStage(P3, "")
             iSTG = DS.GetNumberOfStages
