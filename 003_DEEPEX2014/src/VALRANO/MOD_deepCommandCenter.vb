@@ -354,7 +354,9 @@ Partial Module MOD_DeepCommandCenter
                 If DS(i).LinkToDesignSection = True Then
                     If DS(i).LinkIndex = DSindex Then
                         Dim imyAT As Integer = DS(i).GeneneralAnalysisTypeIndex
-                        If imyAT = MyAT Then
+                        ' A section made below keeps the parent's flags and adds the requested one, so its
+                        ' type is the higher of the two (FE over springs over conventional).
+                        If imyAT = Math.Max(MyAT, mylinkAT) Then
                             myAtIndexMatch = i
                             Exit For
                         End If
