@@ -292,7 +292,7 @@ Partial Public Class DeepCalculator
             delkpbL.Add(Coulomb_Ka(r.frj(i), r.an(nextn), 0, DELPHL(DELPHL.Count - 1), True, True))
             ' Takes the larger Ka of the two adjacent faces. The result is added to qx, so several
             ' surcharges accumulate.
-            Dim DELPN = Math.Max(delkpbU(delkpbU.Count - 1), delkpbL(delkpbL.Count - 1)) * PAY
+            Dim DELPN = Math.Max(delkpbU(delkpbU.Count - 1), delkpbL(delkpbL.Count - 1)) * PAY * LF
             r.qx(i, MyN) += DELPN
 
         Next i
