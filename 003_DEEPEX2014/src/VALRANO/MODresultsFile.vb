@@ -249,6 +249,9 @@ Partial Public Class ResultsFile
         e = e & "ToeFSrot" & D
         e = e & "ToeFSrot_Mdr" & D
         e = e & "ToeFSrot_Mres" & D
+        e = e & "WallBottomActive" & D
+        e = e & "AnyWallIsActive" & D
+        e = e & "WallTopActive" & D
         ' Optional columns are added by file version. The same thresholds gate the unit row, so
         ' each unit stays under its column name.
         If MyVER >= 9.043 Then
@@ -256,6 +259,15 @@ Partial Public Class ResultsFile
         End If
         If MyVER >= 12.78 Then
             e = e & "ToeFS_Circular" & D
+        End If
+        If MyVER >= 12.87 Then
+            ' WriteMinToeFSreq writes ten options, each as an availability flag and a value.
+            For Each nm As String In {"Basal", "Basal_Circular", "Basal_Prandtl", "Basal_PrandtlCN", "HYD", "toe", "toe_Circular", "toe_Length", "toe_Passive", "toe_Rotation"}
+                e = e & "ToeFSreq_" & nm & "_On" & D & "ToeFSreq_" & nm & D
+            Next
+        End If
+        If MyVER >= 17.02 Then
+            e = e & "Toe_TipResist" & D
         End If
 
         e = e & "ToeFS_Embed" & vbNewLine
@@ -298,11 +310,22 @@ Partial Public Class ResultsFile
         e = e & "-" & D
         e = e & UnitM & D
         e = e & UnitM & D
+        e = e & "(T/F)" & D
+        e = e & "(T/F)" & D
+        e = e & "(T/F)" & D
         ' Keep these thresholds equal to those in the name row above.
         If MyVER >= 9.043 Then
             e = e & "-" & D
         End If
         If MyVER >= 12.78 Then
+            e = e & "-" & D
+        End If
+        If MyVER >= 12.87 Then
+            For k As Integer = 1 To 10
+                e = e & "(T/F)" & D & "-" & D
+            Next
+        End If
+        If MyVER >= 17.02 Then
             e = e & "-" & D
         End If
         e = e & "-" & vbNewLine
