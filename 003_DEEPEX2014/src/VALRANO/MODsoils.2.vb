@@ -33,7 +33,7 @@ Partial Module MODsoils
             Dim mymatchcollection = regex.Matches(command)
 
             ' This stays -1 when no knownsoil key is given. It is tested below in two different
-            ' ways: > 0 to apply the catalogue, and < 0 to accept name and description.
+            ' ways: > 0 to apply the catalogue, and <= 0 to accept name and description.
             Dim iKnownSoil As Integer = -1
 
             ' get all evetually KnownSoilIndex (that is very important: it must be set before any other Soil property!!
@@ -41,7 +41,7 @@ Partial Module MODsoils
                 Dim varName As String = Match.Groups(1).Value.Trim()
                 Dim Value As String = Match.Groups(2).Value.Trim()
                 Dim d As Double
-                If (System.Double.TryParse(Value, d)) Then
+                If (System.Double.TryParse(Value, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, d)) Then
                     Select Case varName.ToLower()
                         Case "knowsoiltype", "knownsoil"
                             ' CInt rounds to the nearest integer, and halves go to even, so 2.5
@@ -67,7 +67,7 @@ Partial Module MODsoils
                 Dim d As Double
                 ' Any value that parses as a number takes this branch, so ".name=123" is reported
                 ' as an unrecognized numeric parameter, not as a name.
-                If (System.Double.TryParse(Value, d)) Then
+                If (System.Double.TryParse(Value, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, d)) Then
                     Select Case varName.ToLower()
                         Case "soiltype" : soil.SoilType = CInt(d)
                         Case "rockstrengthmodel" : soil.RockStrengthModel = CInt(d)
@@ -145,10 +145,10 @@ Partial Module MODsoils
                             Console.WriteLine($"Warning: Unrecognized numeric parameter '{varName}', skipping...")
                     End Select
                 Else 'string
-                    ' Name and description are taken from the command only when no knownsoil key
-                    ' was parsed. When one was parsed, the catalogue name is kept even if an
+                    ' Name and description are taken from the command only when no catalogue soil
+                    ' was loaded. When one was loaded, the catalogue name is kept even if an
                     ' explicit name is given.
-                    If (iKnownSoil < 0) Then
+                    If (iKnownSoil <= 0) Then
                         Select Case varName.ToLower()
                             Case "name" : soil.Name = Value
                             Case "description" : soil.Description = Value
