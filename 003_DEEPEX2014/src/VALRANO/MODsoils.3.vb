@@ -37,7 +37,7 @@ Partial Module MODsoils
                     ' Eoed reads the OCR field, so in every case it has to come after the OCR
                     ' assignment. Worked number with unit factors of 1: 2500 × 1.2^0.6 ≈ 2500 ×
                     ' 1.116 ≈ 2789.
-                    Me.Eoed = Math.Round(Me.E * OCR ^ 0.6 * D.S, D.rS)
+                    Me.Eoed = Math.Round(Me.E * OCR ^ 0.6, D.rS)
                     Me.SoilType = CType(Define_SoilType.CLAYEY, Integer)
                     Me.Model = CType(Define_ConstitutiveLaw.MC, Integer)
                     Me.KnownSoilType = 3
@@ -85,7 +85,7 @@ Partial Module MODsoils
                     Me.Pref = Math.Round(2.0 * D.S, D.rS)
                     Me.E = Math.Round(250 * D.S, D.rS)
                     Me.Go = Math.Round(600 * D.S, D.rS)
-                    Me.Eoed = Math.Round(Me.E * OCR ^ 0.6 * D.S, D.rS)
+                    Me.Eoed = Math.Round(Me.E * OCR ^ 0.6, D.rS)
                     Me.SoilType = CType(Define_SoilType.CLAYEY, Integer)
                     Me.Model = CType(Define_ConstitutiveLaw.MC, Integer)
                     Me.KnownSoilType = 2
@@ -131,7 +131,7 @@ Partial Module MODsoils
                     ' This replaces the 1.0 set above, so the Eoed below and the OCR stored on the
                     ' layer both end up with 1.1.
                     OCR = 1.1
-                    Me.Eoed = Math.Round(Me.E * OCR ^ 0.6 * D.S, D.rS)
+                    Me.Eoed = Math.Round(Me.E * OCR ^ 0.6, D.rS)
                     Me.m = 0.8 'Eoed = 300kPa for sigmaC=2000 kPa
                     Me.v = 0.2
                     Me.rEur = 5.0 'new line: use for Rankine model
@@ -174,7 +174,7 @@ Partial Module MODsoils
                     Me.OCR = 3.0
                     ' Must stay after Me.OCR = 3.0 above, since Eoed reads OCR. 3^0.6 ≈ 1.93, so
                     ' with unit factors of 1 Eoed ≈ 575 × 1.93 ≈ 1111.
-                    Me.Eoed = Math.Round(Me.E * OCR ^ 0.6 * D.S, D.rS)
+                    Me.Eoed = Math.Round(Me.E * OCR ^ 0.6, D.rS)
 
                     Me.m = 0.8 'Ladd and DeGroot (2003) Keaveny and Mitchell (1986)
                     Me.v = 0.2
@@ -218,7 +218,7 @@ Partial Module MODsoils
                     Me.Pref = Math.Round(100 * D.S, D.rS)
                     Me.E = Math.Round(30000 * D.S, D.rS)
                     Me.Go = Math.Round(150000 * D.S, D.rS)
-                    Me.Eoed = Math.Round(Me.E * OCR ^ 0.6 * D.S, D.rS)
+                    Me.Eoed = Math.Round(Me.E * OCR ^ 0.6, D.rS)
                     Me.m = 0.8 'Eoed = 300kPa for sigmaC=2000 kPa
                     Me.SoilType = CType(Define_SoilType.CLAYEY, Integer)
                     Me.Model = CType(Define_ConstitutiveLaw.MC, Integer)
@@ -258,7 +258,7 @@ Partial Module MODsoils
                     Me.E = Math.Round(138 * D.S, D.rS)
                     Me.Go = Math.Round(500 * D.S, D.rS)
                     Me.m = 1.0
-                    Me.Eoed = Math.Round(Me.E * OCR ^ 0.6 * D.S, D.rS) 'Eoed = 300kPa for sigmaC=2000 kPa
+                    Me.Eoed = Math.Round(Me.E * OCR ^ 0.6, D.rS) 'Eoed = 300kPa for sigmaC=2000 kPa
                     Me.SoilType = CType(Define_SoilType.CLAYEY, Integer)
                     Me.Model = CType(Define_ConstitutiveLaw.MC, Integer)
                     Me.KnownSoilType = 9
@@ -299,7 +299,7 @@ Partial Module MODsoils
                     Me.Go = Math.Round(2500 * D.S, D.rS)
                     ' This case uses a square-root exponent. OCR 5 gives 5^0.5 ≈ 2.236, so with
                     ' unit factors of 1 Eoed ≈ 800 × 2.236 ≈ 1789.
-                    Me.Eoed = Math.Round(Me.E * OCR ^ 0.5 * D.S, D.rS)
+                    Me.Eoed = Math.Round(Me.E * OCR ^ 0.5, D.rS)
                     Me.m = 0.7
 
                     Me.SoilType = CType(Define_SoilType.CLAYEY, Integer)
@@ -339,7 +339,7 @@ Partial Module MODsoils
                     Me.Pref = Math.Round(2 * D.S, D.rS)
                     Me.E = Math.Round(600 * D.S, D.rS)
                     Me.Go = Math.Round(2000 * D.S, D.rS)
-                    Me.Eoed = Math.Round(Me.E * OCR ^ 0.6 * D.S, D.rS) '
+                    Me.Eoed = Math.Round(Me.E * OCR ^ 0.6, D.rS) '
                     Me.m = 0.7
                     Me.SoilType = CType(Define_SoilType.CLAYEY, Integer)
                     Me.Model = CType(Define_ConstitutiveLaw.MC, Integer)
@@ -379,7 +379,7 @@ Partial Module MODsoils
                     Me.Pref = Math.Round(2 * D.S, D.rS)
                     Me.E = Math.Round(1200 * D.S, D.rS) 'Eoed = 1000 kPa for Sigma’c = 5000 kPa
                     Me.Go = Math.Round(3500 * D.S, D.rS)
-                    Me.Eoed = Math.Round(Me.E * OCR ^ 0.5 * D.S, D.rS)
+                    Me.Eoed = Math.Round(Me.E * OCR ^ 0.5, D.rS)
                     Me.m = 0.4
                     Me.SoilType = CType(Define_SoilType.NON_COHESIVE, Integer)
                     Me.Model = CType(Define_ConstitutiveLaw.MC, Integer)
@@ -467,7 +467,7 @@ Partial Module MODsoils
                     Me.Pref = Math.Round(2 * D.S, D.rS)
                     Me.E = Math.Round(300 * D.S, D.rS)
                     Me.Go = Math.Round(800 * D.S, D.rS)
-                    Me.Eoed = Math.Round(Me.E * OCR ^ 0.6 * D.S, D.rS)
+                    Me.Eoed = Math.Round(Me.E * OCR ^ 0.6, D.rS)
                     Me.SoilType = CType(Define_SoilType.CLAYEY, Integer)
                     Me.Model = CType(Define_ConstitutiveLaw.MC, Integer)
                     Me.KnownSoilType = 4
@@ -506,7 +506,7 @@ Partial Module MODsoils
                     Me.E = Math.Round(1000 * D.S, D.rS)
                     Me.Go = Math.Round(3000 * D.S, D.rS)
                     ' OCR 4 gives 4^0.5 = 2, so with unit factors of 1 Eoed is twice E, 2000.
-                    Me.Eoed = Math.Round(Me.E * OCR ^ 0.5 * D.S, D.rS)
+                    Me.Eoed = Math.Round(Me.E * OCR ^ 0.5, D.rS)
                     Me.SoilType = CType(Define_SoilType.CLAYEY, Integer)
                     Me.Model = CType(Define_ConstitutiveLaw.MC, Integer)
                     Me.KnownSoilType = 5
@@ -546,7 +546,7 @@ Partial Module MODsoils
                     Me.Go = Math.Round(2800 * D.S, D.rS)
                     ' Exponent 0.55: 3.5^0.55 ≈ 1.99, so with unit factors of 1 Eoed ≈ 800 × 1.99
                     ' ≈ 1594.
-                    Me.Eoed = Math.Round(Me.E * OCR ^ 0.55 * D.S, D.rS)
+                    Me.Eoed = Math.Round(Me.E * OCR ^ 0.55, D.rS)
                     Me.SoilType = CType(Define_SoilType.CLAYEY, Integer)
                     Me.Model = CType(Define_ConstitutiveLaw.MC, Integer)
                     Me.KnownSoilType = 6
@@ -583,7 +583,7 @@ Partial Module MODsoils
                     Me.Pref = Math.Round(2 * D.S, D.rS)
                     Me.E = Math.Round(1200 * D.S, D.rS)
                     Me.Go = Math.Round(3500 * D.S, D.rS)
-                    Me.Eoed = Math.Round(Me.E * OCR ^ 0.5 * D.S, D.rS)
+                    Me.Eoed = Math.Round(Me.E * OCR ^ 0.5, D.rS)
                     Me.m = 0.4
                     Me.SoilType = CType(Define_SoilType.NON_COHESIVE, Integer)
                     Me.Model = CType(Define_ConstitutiveLaw.MC, Integer)
@@ -616,8 +616,8 @@ Partial Module MODsoils
                     Me.v = 0.3
                     Me.rEur = 3
                     Me.Bond = Math.Round(7 * D.PR, D.rfc) 'rounding to the unit.
-                    Me.gd = Math.Round(115, D.rg)
-                    Me.gt = Math.Round(120, D.rg)
+                    Me.gd = Math.Round(115 * D.g, D.rg)
+                    Me.gt = Math.Round(120 * D.g, D.rg)
 
                     Me.Su = 0
                     Me.Pref = Math.Round(2 * D.S, D.rS)
@@ -666,7 +666,7 @@ Partial Module MODsoils
                     Me.E = Math.Round(300 * D.S, D.rS) 'Eoed = 100 kPa for sigmaC=500 kPa
                     Me.Go = Math.Round(500 * D.S, D.rS)
                     Me.m = 1.0
-                    Me.Eoed = Math.Round(Me.E * OCR ^ 0.6 * D.S, D.rS) 'Eoed = 300kPa for sigmaC=2000 kPa
+                    Me.Eoed = Math.Round(Me.E * OCR ^ 0.6, D.rS) 'Eoed = 300kPa for sigmaC=2000 kPa
                     Me.SoilType = CType(Define_SoilType.CLAYEY, Integer)
                     Me.Model = CType(Define_ConstitutiveLaw.MC, Integer)
                     Me.KnownSoilType = 16
@@ -708,7 +708,7 @@ Partial Module MODsoils
                     Me.E = Math.Round(617 * D.S, D.rS)
                     Me.Go = Math.Round(1800 * D.S, D.rS)
                     Me.m = 1.0
-                    Me.Eoed = Math.Round(Me.E * OCR ^ 0.6 * D.S, D.rS)
+                    Me.Eoed = Math.Round(Me.E * OCR ^ 0.6, D.rS)
                     Me.SoilType = CType(Define_SoilType.CLAYEY, Integer)
                     Me.Model = CType(Define_ConstitutiveLaw.MC, Integer)
                     Me.KnownSoilType = 17
@@ -718,9 +718,9 @@ Partial Module MODsoils
                     Me.e0 = 1.0
                     Me.Cc = 0.75
                     Me.Cr = 0.1
-                    Me.Kx = Math.Round(9.000000000000001E-09, 10)
-                    Me.Kz = Math.Round(3.0000000000000004E-09, 10)
-                    Me.Cv = 0.05 'cv=0.05 m2/year
+                    Me.Kx = Math.Round(9.000000000000001E-09 * D.L, 10)
+                    Me.Kz = Math.Round(3.0000000000000004E-09 * D.L, 10)
+                    Me.Cv = Math.Round(0.05 * D.L ^ 2, 4) 'cv=0.05 m2/year
                     Me.g70 = 0.0012
                     Me.PYmodel = 4
                     Me.e50 = 0.005
@@ -747,7 +747,7 @@ Partial Module MODsoils
                     Me.E = Math.Round(617 * D.S, D.rS)
                     Me.Go = Math.Round(1800 * D.S, D.rS)
                     Me.m = 1.0
-                    Me.Eoed = Math.Round(Me.E * OCR ^ 0.6 * D.S, D.rS)
+                    Me.Eoed = Math.Round(Me.E * OCR ^ 0.6, D.rS)
                     Me.SoilType = CType(Define_SoilType.CLAYEY, Integer)
                     Me.Model = CType(Define_ConstitutiveLaw.MC, Integer)
                     Me.KnownSoilType = 18
@@ -757,9 +757,9 @@ Partial Module MODsoils
                     Me.e0 = 1.1
                     Me.Cc = 0.75
                     Me.Cr = 0.1
-                    Me.Kx = Math.Round(9.000000000000001E-09, 10)
-                    Me.Kz = Math.Round(3.0000000000000004E-09, 10)
-                    Me.Cv = 0.1 'cv = 0.1 m2/year
+                    Me.Kx = Math.Round(9.000000000000001E-09 * D.L, 10)
+                    Me.Kz = Math.Round(3.0000000000000004E-09 * D.L, 10)
+                    Me.Cv = Math.Round(0.1 * D.L ^ 2, 4) 'cv = 0.1 m2/year
                     Me.g70 = 0.0012
                     Me.PYmodel = 4
                     Me.e50 = 0.005
