@@ -585,7 +585,7 @@ Partial Module MODsoils
 
                 kaP = (1 - Math.Sin((S2.yAngle + S2.FR) * Math.PI / 180)) / (1 + Math.Sin((S2.yAngle + S2.FR) * Math.PI / 180))
                 kaN = (1 - Math.Sin((S1.yAngle + S1.FR) * Math.PI / 180)) / (1 + Math.Sin((S1.yAngle + S1.FR) * Math.PI / 180))
-                S2.KaCV = S1.KaP * kaP / kaN
+                S2.KaCV = S1.KaCV * kaP / kaN
 
                 ' The passive side is rescaled the same way, using Kp = (1 + sin FR) / (1 - sin
                 ' FR), which is 3.0 at FR 30.
@@ -680,7 +680,7 @@ Partial Module MODsoils
 
                 kaP = (1 - Math.Sin((S2.yAngle + S2.FR) * Math.PI / 180)) / (1 + Math.Sin((S2.yAngle + S2.FR) * Math.PI / 180))
                 kaN = (1 - Math.Sin((S1.yAngle + S1.FR) * Math.PI / 180)) / (1 + Math.Sin((S1.yAngle + S1.FR) * Math.PI / 180))
-                S2.KaCV = S1.KaP * kaP / kaN
+                S2.KaCV = S1.KaCV * kaP / kaN
 
                 kaP = (1 + Math.Sin(S2.FR * Math.PI / 180)) / (1 - Math.Sin(S2.FR * Math.PI / 180))
                 kaN = (1 + Math.Sin(S1.FR * Math.PI / 180)) / (1 - Math.Sin(S1.FR * Math.PI / 180))
