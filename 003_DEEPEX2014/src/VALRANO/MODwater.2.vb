@@ -159,6 +159,7 @@ Namespace DEEPEX2014
                 'apply the correction to the load function--this can be done with the effective area ratio
                 'this must also be included in the stream function....that is going to be the tricky thing
                 Dim tempX2 As Double
+                NeedToCalculated = (P3.Buildings IsNot Nothing AndAlso P3.Buildings.Count > 0) OrElse (P3.Footings IsNot Nothing AndAlso P3.Footings.Count > 0) OrElse (DS.LineLoads IsNot Nothing AndAlso DS.LineLoads.Count > 0)
                 '2) Calculate the surcharge stresses from any surcharges on the soil
                 If DS.Surcharges.Count <> 0 Then
                     ' Surcharges that are inactive at this stage or sit on the wall do not trigger
@@ -172,9 +173,9 @@ Namespace DEEPEX2014
                     Next
                 End If
 
-                ' The grid pass and the building base slab pass run only if at least one surcharge
-                ' is active at stage MyN and not on the wall. Buildings, footings or line loads
-                ' without such a surcharge add nothing in this block.
+                ' The grid pass and the building base slab pass run if buildings, footings or line
+                ' loads are present, or if at least one surcharge is active at stage MyN and not
+                ' on the wall.
                 If NeedToCalculated Then
                     'apply a unifrom at rest surchage to the in situ soils
                     'things  to think about:
@@ -234,17 +235,22 @@ Namespace DEEPEX2014
                     ' Loads marked LoadIsGlobalOnly are not applied to the grid points.
                     If Not P3.UniformAreaSurcharges(j).LoadIsGlobalOnly Then
                         'apply this load per grid point---not using the derived class 
-                        Calc_SZ3D_DueToUniformAreaSurcharge(MyN, MyWinst, GP, P3.UniformAreaSurcharges(j), ST, tempUserCode, Wsec, P3)
+                        Try
+                            Calc_SZ3D_DueToUniformAreaSurcharge(MyN, MyWinst, GP, P3.UniformAreaSurcharges(j), ST, tempUserCode, Wsec, P3)
+                        Catch ex As Exception
+                        End Try
                     End If
                 Next
             Catch ex As Exception
             End Try
             ' If PointLoads is Nothing, GetUpperBound throws and the exception is caught, so no
-            ' point loads are added. A failure partway through stops the rest, while loads already
-            ' added stay in place.
+            ' point loads are added. A failing point load is skipped without stopping the others.
             Try
                 For j = 0 To P3.PointLoads.GetUpperBound(0)
-                    Calc_SZ3D_DuePointLoadSurcharge(MyN, MyWinst, GP, P3.PointLoads(j), ST, tempUserCode, P3)
+                    Try
+                        Calc_SZ3D_DuePointLoadSurcharge(MyN, MyWinst, GP, P3.PointLoads(j), ST, tempUserCode, P3)
+                    Catch ex As Exception
+                    End Try
                 Next
             Catch ex As Exception
             End Try
@@ -298,6 +304,7 @@ Namespace DEEPEX2014
             End If
 
             For j = 0 To maxx 'this is the x being considered
+                ystart(j) = maxy1 + 1
                 ' This finds the first row, in array order, whose Y is at or below both the ground
                 ' surface and the load level U.Z. Every row from ystart(j) to maxy1 is then
                 ' loaded, whether or not it passes the test.
@@ -314,12 +321,12 @@ Namespace DEEPEX2014
                 ' wall: both at or left of MyW.X, or both at or right of MyW.X + MyW.W + StartX.
                 ' For example, with wall X 10, W 1 and StartX 0.5 the right side starts at 11.5.
                 ' Every other column is skipped, so a load never reaches across the wall.
-                If U.X(0) <= MyW.X And GP(0, i).X <= MyW.X Then 'the first test considers the 'center' point of the load, the 
+                If U.X(0) <= MyW.X And GP(j, 0).X <= MyW.X Then 'the first test considers the 'center' point of the load, the 
                     'second condition considers whether z is within the radius of the load
                     'when we get to this location we can use to split here
                     'here is where the problems start to surface
                 Else
-                    If U.X(0) >= (MyW.X + (MyW.W + StartX)) And GP(0, i).X >= (MyW.X + (MyW.W + StartX)) Then 'we are outside of the surcharge radius, but still to the right of the wall
+                    If U.X(0) >= (MyW.X + (MyW.W + StartX)) And GP(j, 0).X >= (MyW.X + (MyW.W + StartX)) Then 'we are outside of the surcharge radius, but still to the right of the wall
                         'Fp is not zero
                     Else
                         Continue For
@@ -398,6 +405,7 @@ Namespace DEEPEX2014
             End If
 
             For j = 0 To maxx 'this is the x being considered
+                ystart(j) = maxy1 + 1
                 For i = 0 To maxy1
                     tempX = GP(j, i).X
                     tempY = GP(j, i).Y
@@ -410,12 +418,12 @@ Namespace DEEPEX2014
                 ' A column is loaded only when the load and the column lie on the same side of the
                 ' wall: both at or left of MyW.X, or both at or right of MyW.X + MyW.W + StartX.
                 ' Every other column is skipped.
-                If U.X <= MyW.X And GP(0, i).X <= MyW.X Then 'the first test considers the 'center' point of the load, the 
+                If U.X <= MyW.X And GP(j, 0).X <= MyW.X Then 'the first test considers the 'center' point of the load, the 
                     'second condition considers whether z is within the radius of the load
                     'when we get to this location we can use to split here
                     'here is where the problems start to surface
                 Else
-                    If U.X >= (MyW.X + (MyW.W + StartX)) And GP(0, i).X >= (MyW.X + (MyW.W + StartX)) Then 'we are outside of the surcharge radius, but still to the right of the wall
+                    If U.X >= (MyW.X + (MyW.W + StartX)) And GP(j, 0).X >= (MyW.X + (MyW.W + StartX)) Then 'we are outside of the surcharge radius, but still to the right of the wall
                         'Fp is not zero
                     Else
                         Continue For
@@ -490,6 +498,7 @@ Namespace DEEPEX2014
             Fc = tempUserCode.S(0).F_LV
 
             For j = 0 To maxx 'this is the x being considered
+                ystart(j) = maxy1 + 1
                 For i = 0 To maxy1
                     tempX = GP(j, i).X
                     tempY = GP(j, i).Y
@@ -501,12 +510,12 @@ Namespace DEEPEX2014
                 Next
                 ' The vehicle position for stage MyN decides the side, using the same two-sided
                 ' test as the area and point loads.
-                If U.X(MyN) <= MyW.X And GP(0, i).X <= MyW.X Then 'the first test considers the 'center' point of the load, the 
+                If U.X(MyN) <= MyW.X And GP(j, 0).X <= MyW.X Then 'the first test considers the 'center' point of the load, the 
                     'second condition considers whether z is within the radius of the load
                     'when we get to this location we can use to split here
                     'here is where the problems start to surface
                 Else
-                    If U.X(MyN) >= (MyW.X + (MyW.W + StartX)) And GP(0, i).X >= (MyW.X + (MyW.W + StartX)) Then 'we are outside of the surcharge radius, but still to the right of the wall
+                    If U.X(MyN) >= (MyW.X + (MyW.W + StartX)) And GP(j, 0).X >= (MyW.X + (MyW.W + StartX)) Then 'we are outside of the surcharge radius, but still to the right of the wall
                         'Fp is not zero
                     Else
                         Continue For
