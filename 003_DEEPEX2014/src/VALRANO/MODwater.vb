@@ -302,10 +302,10 @@ Partial Module MODwater
         If X <= MyW.RES.x Then
             'left
             iT = ST.UPRESSL.Y.GetUpperBound(0)
-            If (MyW.RES.EL(i) > ST.UPRESSL.Y(0)) Then
+            If (Z > ST.UPRESSL.Y(0)) Then
                 'assign at top or above
                 uT = ST.UPRESSL.P(0)
-            ElseIf (MyW.RES.EL(i) < ST.UPRESSL.Y(iT)) Then
+            ElseIf (Z < ST.UPRESSL.Y(iT)) Then
                 'assign at bottom or below
                 uT = ST.UPRESSL.P(iT)
             Else 'not above top or below bottom
@@ -330,7 +330,7 @@ Partial Module MODwater
                             If MyW.RES.EL(i) < ST.UPRESSL.Y(j + 1) Then Continue For
                         ElseIf ST.UPRESSL.Y(j) = ST.UPRESSL.Y(j + 1) Then
                             'interpolate as a horizontal line
-                            If ST.UPRESSL.Y(j) <= Z And ST.UPRESSL.Y(j) > Z Then
+                            If ST.UPRESSL.Y(j) = Z Then
 
                                 'hit
                                 uT = ST.UPRESSL.P(j)
@@ -355,10 +355,10 @@ Partial Module MODwater
         Else
             'right
             iT = ST.UPRESSR.Y.GetUpperBound(0)
-            If (MyW.RES.EL(i) > ST.UPRESSR.Y(0)) Then
+            If (Z > ST.UPRESSR.Y(0)) Then
                 'assign at top or above
                 uT = ST.UPRESSR.P(0)
-            ElseIf (MyW.RES.EL(i) < ST.UPRESSR.Y(iT)) Then
+            ElseIf (Z < ST.UPRESSR.Y(iT)) Then
                 'assign at bottom or below
                 uT = ST.UPRESSR.P(iT)
             Else 'not above top or below bottom
@@ -383,7 +383,7 @@ Partial Module MODwater
                             If MyW.RES.EL(i) < ST.UPRESSR.Y(j + 1) Then Continue For
                         ElseIf ST.UPRESSR.Y(j) = ST.UPRESSR.Y(j + 1) Then
                             'interpolate as a horizontal line
-                            If ST.UPRESSR.Y(j) <= Z And ST.UPRESSR.Y(j) > Z Then
+                            If ST.UPRESSR.Y(j) = Z Then
 
                                 'hit
                                 uT = ST.UPRESSR.P(j)
