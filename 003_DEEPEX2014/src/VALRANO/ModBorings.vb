@@ -163,6 +163,7 @@ Namespace DEEPEX2014
                 Dim IntersectionIndex As Integer = -1
                 'find intersection between the line and vertical
                 Dim j, nn As Integer
+                If S.PT Is Nothing Then Exit Function
                 nn = S.PT.GetUpperBound(0)
                 For j = 0 To nn - 1
                     Dim CheckX As Boolean = False
@@ -240,14 +241,15 @@ Namespace DEEPEX2014
                 Else
                     For i = 0 To mx1 - 1
                         If EL(i) >= ZTOP And EL(i + 1) < ZTOP Then
-                            Array_InsertPoint(EL, ZTOP, i)
-                            Array_InsertPoint(LI, IndexN1, i)
-                            Array_InsertPoint(OCR, OCRval, i)
-                            index11 = i
+                            Array_InsertPoint(EL, ZTOP, i + 1)
+                            Array_InsertPoint(LI, IndexN1, i + 1)
+                            Array_InsertPoint(OCR, OCRval, i + 1)
+                            index11 = i + 1
                             Exit For
                         End If
                     Next i
                 End If
+                mx1 = EL.GetUpperBound(0)
                 If ZBOT >= EL(0) Then
                     Array_InsertPoint(EL, ZBOT, 0)
                     Array_InsertPoint(LI, -1, 0)
@@ -266,10 +268,10 @@ Namespace DEEPEX2014
                 Else
                     For i = 0 To mx1 - 1
                         If EL(i) >= ZBOT And EL(i + 1) < ZBOT Then
-                            Array_InsertPoint(EL, ZBOT, i)
-                            Array_InsertPoint(LI, -1, i)
-                            Array_InsertPoint(OCR, OCRval, i)
-                            index12 = i
+                            Array_InsertPoint(EL, ZBOT, i + 1)
+                            Array_InsertPoint(LI, -1, i + 1)
+                            Array_InsertPoint(OCR, OCRval, i + 1)
+                            index12 = i + 1
                             Exit For
                         End If
                     Next i
