@@ -121,9 +121,9 @@ Module MOD_DetectItems
             Yfar = DS.Supports(i).Z
             Xclose = Xfar - LTOT * Math.Cos(THETA)
             Yclose = Yfar - LTOT * Math.Sin(THETA)
-            ' DXP is reset for every support, so the unit-based value set above is not used by any
-            ' case. The default 0.5 applies to types with no Case.
-            DXP = 0.5
+            ' DXP is reset for every support to the unit-based value set above. That default
+            ' applies to types with no Case.
+            DXP = If(DS.MyInfo.UnitSystem = 2, 0.15, 0.5)
             Select Case DS.Supports(i).Type
                 Case 2
                     If (DS.Supports(i).Angle >= 60 And DS.Supports(i).Angle <= 120) Then
@@ -366,9 +366,9 @@ DCONT:      Next i
                     YQ(0) = MySU.z(0, MyStage)
                     If MySU.IsAtLeft = True Then
                         NoSurf = DS.Stages(MyStage).SurfaceL.GetUpperBound(0)
-                        ' NoSurf is the upper bound, and the loop stops at NoSurf - 1. The last
-                        ' vertex of the surface array is never added.
-                        For i = 0 To NoSurf - 1
+                        ' NoSurf is the upper bound, and the loop runs through NoSurf, so the last
+                        ' vertex of the surface array is included.
+                        For i = 0 To NoSurf
                             Xstart = DS.Stages(MyStage).SurfaceL(i).X
                             Y1 = DS.Stages(MyStage).SurfaceL(i).Y
                             If Xstart >= MySU.x(0) And Xstart <= MySU.x(1) Then
@@ -381,7 +381,7 @@ DCONT:      Next i
                         Next
                     Else
                         NoSurf = DS.Stages(MyStage).SurfaceR.GetUpperBound(0)
-                        For i = 0 To NoSurf - 1
+                        For i = 0 To NoSurf
                             Xstart = DS.Stages(MyStage).SurfaceR(i).X
                             Y1 = DS.Stages(MyStage).SurfaceR(i).Y
                             If Xstart >= MySU.x(0) And Xstart <= MySU.x(1) Then
@@ -461,7 +461,11 @@ DCONT:      Next i
                     Try
                         ' The surcharge is one straight line between its end points at this stage.
                         ' A hit needs Y within ±DXX of that line at X.
-                        DYX = (YQ(i + 1) - YQ(i)) / (XQ(i + 1) - XQ(i))
+                        If XQ(i + 1) <> XQ(i) Then
+                            DYX = (YQ(i + 1) - YQ(i)) / (XQ(i + 1) - XQ(i))
+                        Else
+                            DYX = 0
+                        End If
                     Catch ex As Exception
                         DYX = 0
                     End Try
@@ -481,7 +485,7 @@ DCONT:      Next i
 
 
     Public Function DetectWallSurcharge(ByVal MySU As Surcharge, ByVal MyStage As Integer, ByVal X As Double, ByVal Y As Double, ByRef DS As DesignSection) As Boolean
-        If DS.DontUseWalls = True Then Return True
+        If DS.DontUseWalls = True Then Return False
         Dim DXX, DX, Y1, Y2, Xstart, Xfinish, DYX As Double
         Dim z11 As Double, z22 As Double, n1 As Integer, n2 As Integer
         Dim i, NoSurf As Integer
@@ -754,7 +758,7 @@ CONT:   Return DETECTED
                             WallElement.Dispose()
                         Case 6
                             Dim ND As Integer
-                            ND = GetMyDSparent(P3.DesignSections, ND)
+                            ND = GetMyDSparent(P3.DesignSections, nDesignSection)
                             Dim SoilNail As New FRM_SoilNailFacing(ItemIndex, MyN, ND, False)
 
                             If SoilNail.GetVals = True Then
@@ -763,7 +767,7 @@ CONT:   Return DETECTED
                             SoilNail.Dispose()
                         Case 7
                             Dim ND As Integer
-                            ND = GetMyDSparent(P3.DesignSections, ND)
+                            ND = GetMyDSparent(P3.DesignSections, nDesignSection)
                             Dim SoilReinforce As New FRM_Soil_Reinforcement(ItemIndex, MyN, ND, False)
                             If SoilReinforce.GetValues = True Then
                                 UpdateGenTreeNow = True
