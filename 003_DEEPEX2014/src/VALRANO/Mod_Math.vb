@@ -302,8 +302,13 @@ Partial Module Mod_Math
             'retta Y1-a(X1-Xzero)
             'calcolo l'ascissa angolare implicita
             'Xzero=X1-Y1/a
-            Xzero = X1 - Y1 / a
-            r = True
+            If a <> 0.0# Then
+                Xzero = X1 - Y1 / a
+                r = True
+            ElseIf Y1 = 0.0# Then
+                Xzero = X1
+                r = True
+            End If
         End If
         Return r
     End Function
@@ -578,17 +583,17 @@ Partial Module Mod_Math
 
         v1_Perp = New PointF(Math.Cos(a), Math.Sin(a))
         v2_Perp = New PointF(Math.Cos(a1), Math.Sin(a1))
-        ' A horizontal direction always gets the upward normal (0,1), whichever way it points
-        ' along X.
+        ' A horizontal direction gets the exact left normal, (0,1) along +X and (0,-1) along
+        ' -X.
         If v2Unit.Y = 0 Then
             v2_Perp.X = 0
-            v2_Perp.Y = 1
+            v2_Perp.Y = Math.Sign(v2Unit.X)
 
         End If
 
         If v1Unit.Y = 0 Then
             v1_Perp.X = 0
-            v1_Perp.Y = 1
+            v1_Perp.Y = Math.Sign(v1Unit.X)
 
         End If
         ' Find the cross product of v1Unit and v2Unit
@@ -717,7 +722,7 @@ Partial Module Mod_Math
             Dim angleN2N3 As Double = FindAnglefromX(N2, N1) - angleM1
 
 
-            Dim distanceG As Double = radius / Math.Tan(angleN2N3)
+            Dim distanceG As Double = -radius / Math.Tan(angleN2N3)
 
             ' Declare G
             Dim G As New PointF
@@ -770,7 +775,7 @@ Partial Module Mod_Math
 
                 If val2 <= Math.Max(y1, y2) And val2 >= Math.Min(y1, y2) Then
 
-                    yi = val2 : xi = x1
+                    yi = val2 : xi = x1 : ang = FindAnglefromX(xi, yi, xc, yc)
                     r = True
                 End If
             End If
