@@ -67,10 +67,10 @@ Partial Module MOD_SteelBeamCalculator
                 Check_2 = Myy / (0.9 * MsdYY)
             Catch ex As Exception
             End Try
-            ' This is a signed sum of the three ratios. P is not made absolute, so a negative P
-            ' lowers the total. Example: 100/500 + 50/(0.9×100) + 10/(0.9×50) = 0.2 + 0.556 +
+            ' This is a sum of the magnitudes of the three ratios, so a negative P or moment
+            ' adds to the total as a positive one does. Example: 100/500 + 50/(0.9×100) + 10/(0.9×50) = 0.2 + 0.556 +
             ' 0.222 = 0.978.
-            Check_3 = R_semi_rigid2 + Check_1 + Check_2
+            Check_3 = Math.Abs(R_semi_rigid2) + Math.Abs(Check_1) + Math.Abs(Check_2)
 
             Dim CheckFinalArr(2) As String
             Dim P1 = New String(0) {}
@@ -153,14 +153,23 @@ Partial Module MOD_SteelBeamCalculator
                 'Flange
                 tF = MyS.tf
                 tW = MyS.tw
-                BF = MyS.bf
+                If MyS.Type = 0 Then
+                    BF = (MyS.bf - tW) / 2
+                Else
+                    BF = MyS.bf
+                End If
                 ' The web clear depth excludes both flanges, so D = 400 and tf = 15 give 370.
                 bW = MyS.D - 2 * tF
                 Lambda_Section_f = AS4100_Slenderness_Lamda(BF, tF, My_Fy, MyI, MyCalc, True)
-                ' Flange and web both take the limits for a plate supported on both edges in
-                ' uniform compression. Only the cold-formed flag picks them: 30/40 if cold-formed,
-                ' 30/45 otherwise.
-                AS_Slenderness_Limits_Flat_Both_Edges_Sup_Uniform_Comp(MyS, True, False, Lambda_Section_SPf, Lambda_Section_SYf)
+                ' A Type 0 flange outstand takes the limits for a plate supported on one edge in
+                ' uniform compression; other flanges and the web take the limits for a plate
+                ' supported on both edges. Only the cold-formed flag picks them: 30/40 if cold-formed,
+                ' 30/45 otherwise for both-edge plates.
+                If MyS.Type = 0 Then
+                    AS_Slenderness_Limits_Flat_One_Edge_Sup_Uniform_Comp(MyS, True, False, Lambda_Section_SPf, Lambda_Section_SYf)
+                Else
+                    AS_Slenderness_Limits_Flat_Both_Edges_Sup_Uniform_Comp(MyS, True, False, Lambda_Section_SPf, Lambda_Section_SYf)
+                End If
                 ' The element with the larger λ/λy governs, and a tie goes to the web. Example: a
                 ' flange at 23.7/45 = 0.53 beats a web at 18/45 = 0.40.
                 Lambda_ratio_f = Lambda_Section_f / Lambda_Section_SYf
@@ -285,7 +294,7 @@ Partial Module MOD_SteelBeamCalculator
             Return Section_Modulus_Z
         End Function
 
-        Public Sub AS_Slenderness_Limits_Flat_One_Edge_Sup_Uniform_Comp(ByRef MyS As SteelBeam, ByRef Check_HotRolled_ColdFormed As Boolean, ByRef Check_Heavy_Light_Welded As Boolean, ByRef Lamda_Ep As Double, Lamda_Ey As Double)
+        Public Sub AS_Slenderness_Limits_Flat_One_Edge_Sup_Uniform_Comp(ByRef MyS As SteelBeam, ByRef Check_HotRolled_ColdFormed As Boolean, ByRef Check_Heavy_Light_Welded As Boolean, ByRef Lamda_Ep As Double, ByRef Lamda_Ey As Double)
             Dim Lamda_Ep_1 As Double = 1.0
             Dim Lamda_Ey_1 As Double = 1.0
 
@@ -312,7 +321,7 @@ Partial Module MOD_SteelBeamCalculator
             Lamda_Ep = Lamda_Ep_1
             Lamda_Ey = Lamda_Ey_1
         End Sub
-        Public Sub AS_Slenderness_Limits_Flat_One_Edge_Sup_Max_Comp_as_unsuported_edge(ByRef MyS As SteelBeam, ByRef Check_HotRolled_ColdFormed As Boolean, ByRef Check_Heavy_Light_Welded As Boolean, ByRef Lamda_Ep As Double, Lamda_Ey As Double)
+        Public Sub AS_Slenderness_Limits_Flat_One_Edge_Sup_Max_Comp_as_unsuported_edge(ByRef MyS As SteelBeam, ByRef Check_HotRolled_ColdFormed As Boolean, ByRef Check_Heavy_Light_Welded As Boolean, ByRef Lamda_Ep As Double, ByRef Lamda_Ey As Double)
             Dim Lamda_Ep_1 As Double = 1.0
             Dim Lamda_Ey_1 As Double = 1.0
 
@@ -366,7 +375,7 @@ Partial Module MOD_SteelBeamCalculator
             Lamda_Ep = Lamda_Ep_1
             Lamda_Ey = Lamda_Ey_1
         End Sub
-        Public Sub AS_Slenderness_Limits_Flat_Both_Edges_Sup_One_Edge_Comp_Other_Tension(ByRef MyS As SteelBeam, ByRef Check_HotRolled_ColdFormed As Boolean, ByRef Check_Heavy_Light_Welded As Boolean, ByRef Lamda_Ep As Double, Lamda_Ey As Double)
+        Public Sub AS_Slenderness_Limits_Flat_Both_Edges_Sup_One_Edge_Comp_Other_Tension(ByRef MyS As SteelBeam, ByRef Check_HotRolled_ColdFormed As Boolean, ByRef Check_Heavy_Light_Welded As Boolean, ByRef Lamda_Ep As Double, ByRef Lamda_Ey As Double)
             Dim Lamda_Ep_1 As Double = 1.0
             Dim Lamda_Ey_1 As Double = 1.0
 
