@@ -82,7 +82,7 @@ Partial Module Reports
                 'plot strut
                 Dim w As Integer = 640, hImg As Integer = 210
                 Dim bmpStrut As New Bitmap(w, hImg)
-                Dim g As Graphics = Graphics.FromImage(bmpStrut)
+                Using g As Graphics = Graphics.FromImage(bmpStrut)
                 Dim gs As New GraphSetting
                 gs.Xmax = 30
                 gs.Xmin = 0
@@ -105,6 +105,7 @@ Partial Module Reports
                 Dim mainSupport As MOD_Supports.Support
                 ' The strut is drawn from x = 0 to Xmax along y = 0, so it fills the bitmap width.
                 H.DrawStrut2D(g, 0, 0, gs.Xmax, 0, True, 0, 0, gs, Project3D.GeneralInfo, False, 0, False, 0, MathReport.smallFont, mainSupport, 0, False, gp)
+                End Using
                 rb.addImage(0, bmpStrut)
 
                 'MAIN STRUT TABLE
@@ -198,7 +199,7 @@ Partial Module Reports
                 'plot capacity profiles
                 If H.CapProfiles.Count = 0 Then Return rb.getReport()
                 rb.addLine(0, "Hydraulic strut has specifed length-capacity envelopes:", SECTION_TEXT_FONT)
-                Dim CV As New correlationControl.CorrelationValuePicker
+                Using CV As New correlationControl.CorrelationValuePicker
                 Dim ncurves As Integer = H.CapProfiles.Count
                 CV.clearCurves()
                 CV.cmbCurves.Items.Clear()
@@ -224,7 +225,7 @@ Partial Module Reports
                     Next
                 End If
                 Dim bmpGraph As New Bitmap(w, 350)
-                Dim gr As Graphics = Graphics.FromImage(bmpGraph)
+                Using gr As Graphics = Graphics.FromImage(bmpGraph)
                 ' The control is sized to the bitmap before rendering, so the captured rectangle
                 ' matches the 640 x 350 image.
                 CV.Width = w : CV.Height = 350
@@ -232,7 +233,9 @@ Partial Module Reports
                 ' The graph control is rendered off-screen into the bitmap. Only the bitmap is
                 ' added to the report.
                 CV.GraphControl.DrawToBitmap(bmpGraph, New Rectangle(0, 0, CV.Width, CV.Height))
+                End Using
                 rb.addImage(0, bmpGraph)
+                End Using
                 Return rb.getReport()
 
             Catch ex As Exception
