@@ -199,6 +199,8 @@ Partial Module Reports
                     CC.DrawImage(BImg, 50, myTopOffs)
 
                 End If
+                AImg.Dispose()
+                BImg.Dispose()
 
 
                 Dim [sTop] As Double
@@ -253,9 +255,14 @@ Partial Module Reports
             Catch ex As Exception
                 ' Any failure while building the page returns Nothing instead of a report, so
                 ' callers must check for Nothing.
+                System.Diagnostics.Trace.TraceError(ex.ToString())
                 Return Nothing
 
 
+            Finally
+                CC.Dispose()
+                grA.Dispose()
+                grB.Dispose()
             End Try
         End Function
 
@@ -341,7 +348,7 @@ Partial Module Reports
                     grA.GraphControl.Width = TemplateWidth - 50
 
                     grB.GraphControl.Height = ysU / 2 - 100
-                    grB.GraphControl.Width = xs - 50
+                    grB.GraphControl.Width = TemplateWidth - 50
                 End If
 
 
@@ -441,6 +448,8 @@ Partial Module Reports
                     CC.DrawImage(BImg, 50, myTopOffs)
 
                 End If
+                AImg.Dispose()
+                BImg.Dispose()
 
 
                 Dim [sTop] As Double
@@ -491,9 +500,14 @@ Partial Module Reports
                 Return rptX.getReport
 
             Catch ex As Exception
+                System.Diagnostics.Trace.TraceError(ex.ToString())
                 Return Nothing
 
 
+            Finally
+                CC.Dispose()
+                grA.Dispose()
+                grB.Dispose()
             End Try
         End Function
         ''' <summary>
