@@ -158,12 +158,25 @@ Partial Module Reports
             End If
         End Function
 
+        <DllImport("gdi32.dll")>
+        Private Shared Function DeleteObject(ByVal hObject As IntPtr) As Boolean
+        End Function
+
         Public Shared Sub writeImageToXML(ByRef bmp As Bitmap, ByRef xml As System.Xml.XmlTextWriter)
-            Dim img As Image = Image.FromHbitmap(bmp.GetHbitmap())
-            Dim stream As New System.IO.MemoryStream
-            img.Save(stream, ImageFormat.Bmp)
-            Dim bytes() As Byte = stream.GetBuffer
-            xml.WriteBase64(bytes, 0, bytes.Length)
+            Dim hBmp As IntPtr = bmp.GetHbitmap()
+            Try
+                Using img As Image = Image.FromHbitmap(hBmp), stream As New System.IO.MemoryStream
+                    img.Save(stream, ImageFormat.Bmp)
+                    Dim bytes() As Byte = stream.ToArray()
+                    xml.WriteBase64(bytes, 0, bytes.Length)
+                End Using
+            Finally
+                Try
+                    DeleteObject(hBmp)
+                Catch ex As EntryPointNotFoundException
+                    ' Under Mono gdi32 maps to libgdiplus, which has no DeleteObject.
+                End Try
+            End Try
         End Sub
 
         Public Shared Function insertInfoRectangle(ByRef bmp As Bitmap, ByRef title As String, ByRef author As String, ByRef company As String, ByRef owner As String, ByRef version As String, ByRef fileName As String, ByRef time As String, ByRef OptUseBasic As Boolean) As Bitmap
@@ -234,6 +247,11 @@ Partial Module Reports
             ' The title is centred between the x1 column and the right-hand x2 column. At 1200 px
             ' wide the centre is (400 + 900) / 2 = 650.
             rect.DrawString(str, font10, System.Drawing.Brushes.Black, CInt((x1 + width - x2) / 2) - CInt(rect.MeasureString(str, font10).Width / 2), height - heightBase + 8)
+            font10.Dispose()
+            font7.Dispose()
+            font9.Dispose()
+            line.Dispose()
+            rect.Dispose()
             Return graph
         End Function
 
@@ -532,11 +550,11 @@ Partial Module Reports
         ''' <returns>Made label</returns>
         ''' <remarks></remarks>
         Public Function addText(ByVal left As Integer, ByRef text As String, ByVal font As Font) As XRLabel
-            Return addText(left, pageWidth(), text, font)
+            Return addText(left, pageWidth() - left, text, font)
         End Function
 
         Public Function addText(ByVal left As Integer, ByRef text As String, ByVal font As Font, ByVal Center As Boolean) As XRLabel
-            Return addText(left, pageWidth(), text, font, Center)
+            Return addText(left, pageWidth() - left, text, font, Center)
         End Function
 
         ''' <summary>
