@@ -115,7 +115,6 @@ Partial Module Reports
                 subreport.CreateDocument()
                 subreport.Pages.Add(report.Pages(pageNum))
                 subreport.PrintingSystem.ContinuousPageNumbering = True
-                subreport.ShowPreviewDialog()
                 ' Per-page name, e.g. "out.doc" page 0 gives "out.doc0_tmp.rtf".
                 Dim tmpName As String = fileName & pageNum.ToString() & "_tmp.rtf"
                 subreport.ExportToRtf(tmpName)
