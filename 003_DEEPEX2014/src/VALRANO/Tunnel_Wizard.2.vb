@@ -21,6 +21,7 @@ Partial Public Class Tunnel_Wizard
         Dim H_Lining As Double = H + Hb
 
         Dim xp As New List(Of Double), zp As New List(Of Double)
+        Dim penOutline As New Pen(Brushes.Black, 0.1)
         Dim penThickness As New Pen(Brushes.Black, 0.1)
         penThickness.DashStyle = Drawing2D.DashStyle.Dash
 
@@ -65,7 +66,7 @@ Partial Public Class Tunnel_Wizard
 
         End If
         ' With no step count selected (SelectedIndex -1) the point lists are still empty here.
-        graphicssketch.drawFillPolygon(New Pen(Brushes.Black, 0.1), Brushes.White, xp, zp, scale, 0, 0)
+        graphicssketch.drawFillPolygon(penOutline, Brushes.White, xp, zp, scale, 0, 0)
 
         'horizontal excavation
         If CBX_SEM_SH_ExcSteps.SelectedIndex = 0 Then
@@ -74,9 +75,9 @@ Partial Public Class Tunnel_Wizard
             ' The 3 / scale offset is half the 6 / scale bar height used below.
             Dim zz As Double = H_Lining / 2 - 3 / scale
 
-            graphicssketch.drawFillRectangular(New Pen(Brushes.Black, 0.1), Brushes.Gray, widthL - 60 / scale, 6 / scale, scale, scale, yy, zz, True)
+            graphicssketch.drawFillRectangular(penOutline, Brushes.Gray, widthL - 60 / scale, 6 / scale, scale, scale, yy, zz, True)
             zz = -H_Lining / 2 + 3 / scale
-            graphicssketch.drawFillRectangular(New Pen(Brushes.Black, 0.1), Brushes.Gray, widthL - 60 / scale, 6 / scale, scale, scale, yy, zz, True)
+            graphicssketch.drawFillRectangular(penOutline, Brushes.Gray, widthL - 60 / scale, 6 / scale, scale, scale, yy, zz, True)
 
             'dimentions
             graphicssketch.drawline(penThickness, widthL / 2 - 30 / scale, widthL / 2 - 30 / scale, H_Lining / 2 + 30 / scale, -H_Lining / 2 - 10 / scale, scale, scale)
@@ -91,13 +92,13 @@ Partial Public Class Tunnel_Wizard
             Dim yy As Double = -30 / scale
             Dim zz As Double = H_Lining / 2 - 3 / scale
             'dimentions
-            graphicssketch.drawFillRectangular(New Pen(Brushes.Black, 0.1), Brushes.Gray, widthL - 60 / scale, 6 / scale, scale, scale, yy, zz, True)
+            graphicssketch.drawFillRectangular(penOutline, Brushes.Gray, widthL - 60 / scale, 6 / scale, scale, scale, yy, zz, True)
 
             yy = widthL / 4 - 30 / scale : zz = H_Lining / 2 - TXT_SEM_Seq_s_h1.Text + 3 / scale
-            graphicssketch.drawFillRectangular(New Pen(Brushes.Black, 0.1), Brushes.Gray, widthL / 2 - 60 / scale, 6 / scale, scale, scale, yy, zz, True)
+            graphicssketch.drawFillRectangular(penOutline, Brushes.Gray, widthL / 2 - 60 / scale, 6 / scale, scale, scale, yy, zz, True)
 
             yy = -widthL / 4 - 30 / scale : zz = -H_Lining / 2 + 3 / scale
-            graphicssketch.drawFillRectangular(New Pen(Brushes.Black, 0.1), Brushes.Gray, widthL / 2 - 60 / scale, 6 / scale, scale, scale, yy, zz, True)
+            graphicssketch.drawFillRectangular(penOutline, Brushes.Gray, widthL / 2 - 60 / scale, 6 / scale, scale, scale, yy, zz, True)
 
             graphicssketch.drawline(penThickness, widthL / 2 - 30 / scale, widthL / 2 - 30 / scale, H_Lining / 2 + 30 / scale, H_Lining / 2 - TXT_SEM_Seq_s_h1.Text - 10 / scale, scale, scale)
             graphicssketch.drawString(widthL / 2 - 30 / scale, H_Lining / 2 - TXT_SEM_Seq_s_h1.Text - 20 / scale, "stage i+1:", scale)
@@ -119,13 +120,13 @@ Partial Public Class Tunnel_Wizard
             Dim yy As Double = -30 / scale
             Dim zz As Double = H_Lining / 2 - 3 / scale
             'dimentions
-            graphicssketch.drawFillRectangular(New Pen(Brushes.Black, 0.1), Brushes.Gray, widthL - 60 / scale, 6 / scale, scale, scale, yy, zz, True)
+            graphicssketch.drawFillRectangular(penOutline, Brushes.Gray, widthL - 60 / scale, 6 / scale, scale, scale, yy, zz, True)
 
             yy = widthL / 3 - 30 / scale : zz = H_Lining / 2 - TXT_SEM_Seq_d_h1.Text + 3 / scale
-            graphicssketch.drawFillRectangular(New Pen(Brushes.Black, 0.1), Brushes.Gray, widthL / 3 - 60 / scale, 6 / scale, scale, scale, yy, zz, True)
+            graphicssketch.drawFillRectangular(penOutline, Brushes.Gray, widthL / 3 - 60 / scale, 6 / scale, scale, scale, yy, zz, True)
 
             yy = -widthL / 3 - 30 / scale : zz = -H_Lining / 2 + 3 / scale
-            graphicssketch.drawFillRectangular(New Pen(Brushes.Black, 0.1), Brushes.Gray, widthL / 3 - 60 / scale, 6 / scale, scale, scale, yy, zz, True)
+            graphicssketch.drawFillRectangular(penOutline, Brushes.Gray, widthL / 3 - 60 / scale, 6 / scale, scale, scale, yy, zz, True)
 
             graphicssketch.drawline(penThickness, widthL / 2 - 30 / scale, widthL / 2 - 30 / scale, H_Lining / 2 + 30 / scale, H_Lining / 2 - TXT_SEM_Seq_d_h1.Text - 10 / scale, scale, scale)
             graphicssketch.drawString(widthL / 2 - 30 / scale, H_Lining / 2 - TXT_SEM_Seq_d_h1.Text - 20 / scale, "stage i+1:", scale)
@@ -159,12 +160,13 @@ Partial Public Class Tunnel_Wizard
             Dim NbD As Integer = CInt((widthL - 30 / scale) / TXT_SEM_Srb.Text)
             'distance between them in y direction
 
+            Dim penBolt As New Pen(Brushes.Black, 0.3)
             For i As Integer = 0 To NbD - 1
                 ' NbD uses CInt, which rounds halves to even: widthL = 20, 30 / scale = 1 and Srb
                 ' = 2 give 9.5, so 10 bolts. Bolts start 30 / scale in from the right edge, step
                 ' left by Srb and rise Lrb above the crown. An NbD of 0 draws none. An Srb of 0
                 ' makes the quotient infinite, and CInt then throws OverflowException.
-                graphicssketch.drawline(New Pen(Brushes.Black, 0.3), widthL / 2 - 30 / scale - i * TXT_SEM_Srb.Text, widthL / 2 - 30 / scale - i * TXT_SEM_Srb.Text, H_Lining / 2, H_Lining / 2 + TXT_SEM_Lrb.Text, scale, scale)
+                graphicssketch.drawline(penBolt, widthL / 2 - 30 / scale - i * TXT_SEM_Srb.Text, widthL / 2 - 30 / scale - i * TXT_SEM_Srb.Text, H_Lining / 2, H_Lining / 2 + TXT_SEM_Lrb.Text, scale, scale)
             Next
 
             ' The label is rounded to RoundDX decimals, and the dimension spans the first bolt
@@ -172,7 +174,10 @@ Partial Public Class Tunnel_Wizard
             Dim st As String = "Srb=" & Math.Round(CDbl(TXT_SEM_Srb.Text), Project3D.GeneralInfo.RoundDX) & Project3D.GeneralInfo.UnitL
             'dimention
             graphicssketch.drawHorDim(widthL / 2 - 30 / scale - TXT_SEM_Srb.Text, H_Lining / 2 + 20 / scale, widthL / 2 - 30 / scale, H_Lining / 2 + 20 / scale, st, 0, scale)
+            penBolt.Dispose()
         End If
+        penOutline.Dispose()
+        penThickness.Dispose()
 
     End Sub
     ''' <summary>
