@@ -173,7 +173,7 @@ Public Class FRM_SlabsMultiReinforcement
                 Case 3
                     ' A typed area replaces the computed one until the bar or the count changes
                     ' again.
-                    ValidateNumber(val)
+                    ValidateNumberTextInput(val)
                     dv = CDbl(val)
                     If dv < 0 Then
                         dv = 0
@@ -186,6 +186,20 @@ Public Class FRM_SlabsMultiReinforcement
             Me.Invalidate()
 
         Catch ex As Exception
+            ' The cell is set back to the value the section still holds.
+            Try
+                Select Case iC
+                    Case 0
+                        DGV_TOP.Item(iC, iR).Value = SL.RStop(iR).C.ToString
+                    Case 1
+                        DGV_TOP.Item(iC, iR).Value = CStr(SL.RStop(iR).R.Name)
+                    Case 2
+                        DGV_TOP.Item(iC, iR).Value = SL.RStop(iR).N.ToString
+                    Case 3
+                        DGV_TOP.Item(iC, iR).Value = SL.RStop(iR).Ast.ToString
+                End Select
+            Catch ex2 As Exception
+            End Try
         End Try
 
     End Sub
@@ -234,7 +248,7 @@ Public Class FRM_SlabsMultiReinforcement
                     SL.RSbot(iR).Ast = Math.Round(SL.RSbot(iR).R.Ast * SL.RSbot(iR).N, 3)
                     DGV_BOT.Item(3, iR).Value = SL.RSbot(iR).Ast
                 Case 3
-                    ValidateNumber(val)
+                    ValidateNumberTextInput(val)
                     dv = CDbl(val)
                     If dv < 0 Then
                         dv = 0
@@ -247,6 +261,20 @@ Public Class FRM_SlabsMultiReinforcement
             Me.Invalidate()
 
         Catch ex As Exception
+            ' The cell is set back to the value the section still holds.
+            Try
+                Select Case iC
+                    Case 0
+                        DGV_BOT.Item(iC, iR).Value = SL.RSbot(iR).C.ToString
+                    Case 1
+                        DGV_BOT.Item(iC, iR).Value = CStr(SL.RSbot(iR).R.Name)
+                    Case 2
+                        DGV_BOT.Item(iC, iR).Value = SL.RSbot(iR).N.ToString
+                    Case 3
+                        DGV_BOT.Item(iC, iR).Value = SL.RSbot(iR).Ast.ToString
+                End Select
+            Catch ex2 As Exception
+            End Try
         End Try
 
     End Sub
@@ -400,6 +428,12 @@ Public Class FRM_SlabsMultiReinforcement
 
         Catch ex As Exception
 
+        Finally
+            G.Dispose()
+            PenRed.Dispose()
+            fT.Dispose()
+            fM.Dispose()
+            fB.Dispose()
         End Try
 
     End Sub
