@@ -34,13 +34,16 @@ Namespace DEEPEX2014
             For j = 0 To oldsec.IntPolUser.Count - 1
                 IntPolUser.Add(oldsec.IntPolUser(j).copyme)
             Next
+            Areas.Clear()
             For j = 0 To oldsec.Areas.Count - 1
                 Areas.Add(oldsec.Areas(j).copyme)
             Next
+            ControlableSegmentsEx.Clear()
             For j = 0 To oldsec.ControlableSegmentsEx.Count - 1
                 ControlableSegmentsEx.Add(oldsec.ControlableSegmentsEx(j).copyme)
             Next
 
+            ControlableSegmentsIn.Clear()
             For j = 0 To oldsec.ControlableSegmentsIn.Count - 1
                 ControlableSegmentsIn.Add(oldsec.ControlableSegmentsIn(j).copyme)
             Next
@@ -525,7 +528,8 @@ Namespace DEEPEX2014
             ' Count is re-read on each pass because the Eliminate calls insert nodes into p1 at i
             ' + 1. The new node is then visited as the start of the remaining half of the edge.
             While j < p1.n.Count - 1
-                For k = 0 To p2.n.Count - 2
+                Dim k As Integer = 0
+                While k < p2.n.Count - 1
                     ' Edges joining the same two node ids, in either direction, are the same edge
                     ' and are not tested.
                     If p1.n(j).id = p2.n(k).id And p1.n(j + 1).id = p2.n(k + 1).id Then
@@ -566,7 +570,8 @@ Namespace DEEPEX2014
                         End If
 
                     End If
-                Next
+                    k += 1
+                End While
                 j += 1
             End While
 
