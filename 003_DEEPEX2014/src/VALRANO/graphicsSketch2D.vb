@@ -203,7 +203,7 @@ Public Class graphicsSketch2D
         Dim p(NumpointsLoc - 1) As Point
         Dim bfmax As Double = beam.BM.bf / 2
         ' This is the inner face of the web, measured from the left flange tip.
-        Dim twmin As Double = -bfmax + beam.BM.tw / 2
+        Dim twmin As Double = -bfmax + beam.BM.tw
         Dim t1 = beam.BM.D / 2
         Dim t2 = beam.BM.D / 2 - beam.BM.tf
         p(0).X = CInt(Midwidth + scalex * (-bfmax))
@@ -628,28 +628,26 @@ Public Class graphicsSketch2D
     Friend Sub drawFillHollowRectangular(pen, brush, H, B, th, tb, scalex, scaley, xc, yc, theta)
         Dim numpointsLocal As Single = 4
         Dim p(0 To numpointsLocal - 1) As Point
-        p(0).X = CInt(Midwidth + scalex * (xc - B / 2))
-        p(0).Y = CInt(Midheight - scaley * (yc - H / 2)) 'OTTENGO IL VALORE X DELL INIZIO DEL DISEGNO
-        p(1).X = CInt(Midwidth + scalex * (xc + B / 2))
-        p(1).Y = CInt(Midheight - scaley * (yc - H / 2)) 'OTTENGO IL VALORE X DELL INIZIO DEL DISEGNO
-        p(2).X = CInt(Midwidth + scalex * (xc + B / 2))
-        p(2).Y = CInt(Midheight - scaley * (yc + H / 2)) 'OTTENGO IL VALORE X DELL INIZIO DEL DISEGNO
-        p(3).X = CInt(Midwidth + scalex * (xc - B / 2))
-        p(3).Y = CInt(Midheight - scaley * (yc + H / 2)) 'OTTENGO IL VALORE X DELL INIZIO DEL DISEGNO
+        p(0).X = CInt(Midwidth + scalex * (-B / 2))
+        p(0).Y = CInt(Midheight - scaley * (-H / 2)) 'OTTENGO IL VALORE X DELL INIZIO DEL DISEGNO
+        p(1).X = CInt(Midwidth + scalex * (B / 2))
+        p(1).Y = CInt(Midheight - scaley * (-H / 2)) 'OTTENGO IL VALORE X DELL INIZIO DEL DISEGNO
+        p(2).X = CInt(Midwidth + scalex * (B / 2))
+        p(2).Y = CInt(Midheight - scaley * (H / 2)) 'OTTENGO IL VALORE X DELL INIZIO DEL DISEGNO
+        p(3).X = CInt(Midwidth + scalex * (-B / 2))
+        p(3).Y = CInt(Midheight - scaley * (H / 2)) 'OTTENGO IL VALORE X DELL INIZIO DEL DISEGNO
 
-        Dim path As New System.Drawing.Drawing2D.GraphicsPath(Drawing2D.FillMode.Winding)
-        path.AddLines(p)
         Dim p2(0 To numpointsLocal - 1) As Point
         ' The inner opening is (B - 2*tb) by (H - 2*th). For example, B 0.3 and tb 0.01 give an
         ' inner width of 0.28.
-        p2(0).X = CInt(Midwidth + scalex * (xc - (B - 2 * tb) / 2))
-        p2(0).Y = CInt(Midheight - scaley * (yc - (H - 2 * th) / 2)) 'OTTENGO IL VALORE X DELL INIZIO DEL DISEGNO
-        p2(1).X = CInt(Midwidth + scalex * (xc + (B - 2 * tb) / 2))
-        p2(1).Y = CInt(Midheight - scaley * (yc - (H - 2 * th) / 2)) 'OTTENGO IL VALORE X DELL INIZIO DEL DISEGNO
-        p2(2).X = CInt(Midwidth + scalex * (xc + (B - 2 * tb) / 2))
-        p2(2).Y = CInt(Midheight - scaley * (yc + (H - 2 * th) / 2)) 'OTTENGO IL VALORE X DELL INIZIO DEL DISEGNO
-        p2(3).X = CInt(Midwidth + scalex * (xc - (B - 2 * tb) / 2))
-        p2(3).Y = CInt(Midheight - scaley * (yc + (H - 2 * th) / 2)) 'OTTENGO IL VALORE X DELL INIZIO DEL DISEGNO
+        p2(0).X = CInt(Midwidth + scalex * (-(B - 2 * tb) / 2))
+        p2(0).Y = CInt(Midheight - scaley * (-(H - 2 * th) / 2)) 'OTTENGO IL VALORE X DELL INIZIO DEL DISEGNO
+        p2(1).X = CInt(Midwidth + scalex * ((B - 2 * tb) / 2))
+        p2(1).Y = CInt(Midheight - scaley * (-(H - 2 * th) / 2)) 'OTTENGO IL VALORE X DELL INIZIO DEL DISEGNO
+        p2(2).X = CInt(Midwidth + scalex * ((B - 2 * tb) / 2))
+        p2(2).Y = CInt(Midheight - scaley * ((H - 2 * th) / 2)) 'OTTENGO IL VALORE X DELL INIZIO DEL DISEGNO
+        p2(3).X = CInt(Midwidth + scalex * (-(B - 2 * tb) / 2))
+        p2(3).Y = CInt(Midheight - scaley * ((H - 2 * th) / 2)) 'OTTENGO IL VALORE X DELL INIZIO DEL DISEGNO
 
         If theta <> 0 Then 'CICLO PER IL CALCOLO DELLA TRASFORMAZIONE DI ROTAZIONE
             Dim y As Single
@@ -675,6 +673,8 @@ Public Class graphicsSketch2D
             p2(V - 1).Y = -scaley * yc + p2(V - 1).Y
         Next V
 
+        Dim path As New System.Drawing.Drawing2D.GraphicsPath(Drawing2D.FillMode.Winding)
+        path.AddLines(p)
         Dim path2 As New System.Drawing.Drawing2D.GraphicsPath(Drawing2D.FillMode.Winding)
         path2.AddLines(p2)
         Dim region As New Region(path)
