@@ -324,10 +324,12 @@ Public Class layerGEO3D
         Dim GraphicElement As New GraphicsObjectInt
 
         ' Late-bound list. TriangleSmoothedMesh must be set whenever usebicubic is False.
-        Dim tris As Object = Me.TriangleSmoothedMesh.Triangles
+        Dim tris As Object
 
         If usebicubic = True Then
             tris = Me.CubicMesh.Triangles
+        Else
+            tris = Me.TriangleSmoothedMesh.Triangles
         End If
 
         Dim G As Integer = tris.Count
