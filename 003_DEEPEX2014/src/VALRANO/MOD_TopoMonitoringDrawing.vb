@@ -556,7 +556,7 @@ Public Module MOD_TopoMonitoringDrawing
                         If M.Displacement.z > 0 Then AX = Math.PI / 2
 
                         If R1 <> 0 Then
-                            Dim level = System.Math.Min(ScaleDX * R1, MyL)
+                            Dim level = System.Math.Min(Math.Abs(ScaleDX * R1), MyL)
                             Call Draw_Arrow_From(g, 5, X, Y, Math.Abs(level), AX, (Math.Round(R1, IntPoints) & TxMeas), True, Pens.Red, MOD_DrawDeepEX2D.MyFontMedium)
                         End If
 
@@ -576,7 +576,7 @@ Public Module MOD_TopoMonitoringDrawing
                         AX = 0
                         If mypr.x < 0 Then AX = Math.PI
                         If R1 <> 0 Then
-                            Dim level = System.Math.Min(ScaleDX * R1, MyL)
+                            Dim level = System.Math.Min(Math.Abs(ScaleDX * R1), MyL)
                             Call Draw_Arrow_From(g, 5, X, Y, Math.Abs(level), AX, (Math.Round(R1, IntPoints) & TxMeas), True, Pens.DarkRed, MOD_DrawDeepEX2D.MyFontMedium)
                         End If
 
@@ -598,7 +598,7 @@ Public Module MOD_TopoMonitoringDrawing
                         AX = 0
                         If mypr.x < 0 Then AX = Math.PI
                         If R1 <> 0 Then
-                            Dim level = System.Math.Min(ScaleDX * R1, MyL)
+                            Dim level = System.Math.Min(Math.Abs(ScaleDX * R1), MyL)
                             Call Draw_Arrow_From(g, 5, X, Y, Math.Abs(level), AX, (Math.Round(R1, IntPoints) & TxMeas), True, Pens.DarkRed, MOD_DrawDeepEX2D.MyFontMedium)
                         End If
 
