@@ -192,7 +192,7 @@ Partial Module MOD_TiltMeter
                 Else
                     INIVAL = Me.Readings(INITRDG).READ(i).VALUE
                 End If
-                Me.Readings(INITRDG).READ(i).DELTA = 0
+                Me.Readings(INITRDG).READ(i).DELTA = Me.Readings(INITRDG).READ(i).VALUE - INIVAL
                 If Me.Readings.Count > INITRDG + 1 Then
                     For j As Integer = INITRDG + 1 To Me.Readings.Count - 1
                         Me.Readings(j).READ(i).VALUE = Me.ProcessSensorRawValue(Me.Readings(j), i, Me.Sensors(i))
@@ -410,7 +410,8 @@ Partial Module MOD_TiltMeter
             For i As Integer = 0 To iyIndex.Count - 1
                 ind = iyIndex(i)
                 If Sensors(ind).UseConversionFactor Then
-                    Dim mydblval As Double = CDbl(Me.Readings(INITRDG).READ(ind).RAW)
+                    Dim mydblval As Double = 0
+                    If Me.Readings(INITRDG).READ(ind).RAW <> "" Then mydblval = CDbl(Me.Readings(INITRDG).READ(ind).RAW)
                     Me.Readings(INITRDG).READ(ind).VALUE = Me.Sensors(ind).ProcessThermistorOhmResistance(mydblval, Me.Sensors(ind).ConversionTypeEquation)
                 Else
                     Me.Readings(INITRDG).READ(ind).VALUE = Me.ProcessSensorRawValue(Me.Readings(INITRDG), ind, Me.Sensors(ind))
@@ -425,7 +426,8 @@ Partial Module MOD_TiltMeter
 
                     If Me.Sensors(ind).UseConversionFactor Then
                         For j As Integer = INITRDG + 1 To Me.Readings.Count - 1
-                            Dim mydblval As Double = CDbl(Me.Readings(j).READ(ind).RAW)
+                            Dim mydblval As Double = 0
+                            If Me.Readings(j).READ(ind).RAW <> "" Then mydblval = CDbl(Me.Readings(j).READ(ind).RAW)
                             Me.Readings(j).READ(ind).VALUE = Me.Sensors(ind).ProcessThermistorOhmResistance(mydblval, Me.Sensors(ind).ConversionTypeEquation)
                             Me.Readings(j).READ(ind).DELTA = Me.Readings(j).READ(ind).VALUE - INIVAL
                         Next
@@ -534,7 +536,8 @@ Partial Module MOD_TiltMeter
             For i As Integer = 0 To iyIndex.Count - 1
                 ind = iyIndex(i)
                 If Sensors(ind).UseConversionFactor Then
-                    Dim mydblval As Double = CDbl(Me.Readings(INITRDG).READ(ind).RAW)
+                    Dim mydblval As Double = 0
+                    If Me.Readings(INITRDG).READ(ind).RAW <> "" Then mydblval = CDbl(Me.Readings(INITRDG).READ(ind).RAW)
                     Me.Readings(INITRDG).READ(ind).VALUE = Me.Sensors(ind).ProcessThermistorOhmResistance(mydblval, Me.Sensors(ind).ConversionTypeEquation)
                 Else
                     Me.Readings(INITRDG).READ(ind).VALUE = Me.ProcessSensorRawValue(Me.Readings(INITRDG), ind, Me.Sensors(ind))
@@ -549,7 +552,8 @@ Partial Module MOD_TiltMeter
 
                     If Me.Sensors(ind).UseConversionFactor Then
                         For j As Integer = INITRDG + 1 To Me.Readings.Count - 1
-                            Dim mydblval As Double = CDbl(Me.Readings(j).READ(ind).RAW)
+                            Dim mydblval As Double = 0
+                            If Me.Readings(j).READ(ind).RAW <> "" Then mydblval = CDbl(Me.Readings(j).READ(ind).RAW)
                             Me.Readings(j).READ(ind).VALUE = Me.Sensors(ind).ProcessThermistorOhmResistance(mydblval, Me.Sensors(ind).ConversionTypeEquation)
                             Me.Readings(j).READ(ind).DELTA = Me.Readings(j).READ(ind).VALUE - INIVAL
                         Next
