@@ -267,19 +267,19 @@ Partial Module MOD_Walls
         ' section. Only the forces, factor and length differ.
         If CheckL And CheckR Then
             If BL.StressCheck > BR.StressCheck Then
-                iOK = Redesign_WallSlab_CIRcolTop(Temp_Concrete, LR.Mx, LR.P, FL, LuXL, Rebars, MyR.SLB_Smin, MyR.SLB_Smax, MyR.SLB_DS, MyR.WL_SLW_Increase, MyR.WL_SLW_Dmax, MyR.WL_SP_Dminus, MyI, P3.Concrete, P3.RebarSteel)
-                iOK = Redesign_WallSlab_CIRcolTop(Temp_Concrete, LL.Mx, LL.P, FR, LuXR, Rebars, MyR.SLB_Smin, MyR.SLB_Smax, MyR.SLB_DS, MyR.WL_SLW_Increase, MyR.WL_SLW_Dmax, MyR.WL_SP_Dminus, MyI, P3.Concrete, P3.RebarSteel)
+                iOK = Redesign_WallSlab_CIRcolTop(Temp_Concrete, LR.Mx, LR.P, FR, LuXR, Rebars, MyR.SLB_Smin, MyR.SLB_Smax, MyR.SLB_DS, MyR.WL_SLW_Increase, MyR.WL_SLW_Dmax, MyR.WL_SP_Dminus, MyI, P3.Concrete, P3.RebarSteel)
+                iOK = Redesign_WallSlab_CIRcolTop(Temp_Concrete, LL.Mx, LL.P, FL, LuXL, Rebars, MyR.SLB_Smin, MyR.SLB_Smax, MyR.SLB_DS, MyR.WL_SLW_Increase, MyR.WL_SLW_Dmax, MyR.WL_SP_Dminus, MyI, P3.Concrete, P3.RebarSteel)
             Else
-                iOK = Redesign_WallSlab_CIRcolTop(Temp_Concrete, LL.Mx, LL.P, FR, LuXR, Rebars, MyR.SLB_Smin, MyR.SLB_Smax, MyR.SLB_DS, MyR.WL_SLW_Increase, MyR.WL_SLW_Dmax, MyR.WL_SP_Dminus, MyI, P3.Concrete, P3.RebarSteel)
-                iOK = Redesign_WallSlab_CIRcolTop(Temp_Concrete, LR.Mx, LR.P, FL, LuXL, Rebars, MyR.SLB_Smin, MyR.SLB_Smax, MyR.SLB_DS, MyR.WL_SLW_Increase, MyR.WL_SLW_Dmax, MyR.WL_SP_Dminus, MyI, P3.Concrete, P3.RebarSteel)
+                iOK = Redesign_WallSlab_CIRcolTop(Temp_Concrete, LL.Mx, LL.P, FL, LuXL, Rebars, MyR.SLB_Smin, MyR.SLB_Smax, MyR.SLB_DS, MyR.WL_SLW_Increase, MyR.WL_SLW_Dmax, MyR.WL_SP_Dminus, MyI, P3.Concrete, P3.RebarSteel)
+                iOK = Redesign_WallSlab_CIRcolTop(Temp_Concrete, LR.Mx, LR.P, FR, LuXR, Rebars, MyR.SLB_Smin, MyR.SLB_Smax, MyR.SLB_DS, MyR.WL_SLW_Increase, MyR.WL_SLW_Dmax, MyR.WL_SP_Dminus, MyI, P3.Concrete, P3.RebarSteel)
             End If
         Else
             If LL.Mx > LR.Mx Then
-                iOK = Redesign_WallSlab_CIRcolTop(Temp_Concrete, LR.Mx, LR.P, FL, LuXL, Rebars, MyR.SLB_Smin, MyR.SLB_Smax, MyR.SLB_DS, MyR.WL_SLW_Increase, MyR.WL_SLW_Dmax, MyR.WL_SP_Dminus, MyI, P3.Concrete, P3.RebarSteel)
-                iOK = Redesign_WallSlab_CIRcolTop(Temp_Concrete, LL.Mx, LL.P, FR, LuXR, Rebars, MyR.SLB_Smin, MyR.SLB_Smax, MyR.SLB_DS, MyR.WL_SLW_Increase, MyR.WL_SLW_Dmax, MyR.WL_SP_Dminus, MyI, P3.Concrete, P3.RebarSteel)
+                iOK = Redesign_WallSlab_CIRcolTop(Temp_Concrete, LR.Mx, LR.P, FR, LuXR, Rebars, MyR.SLB_Smin, MyR.SLB_Smax, MyR.SLB_DS, MyR.WL_SLW_Increase, MyR.WL_SLW_Dmax, MyR.WL_SP_Dminus, MyI, P3.Concrete, P3.RebarSteel)
+                iOK = Redesign_WallSlab_CIRcolTop(Temp_Concrete, LL.Mx, LL.P, FL, LuXL, Rebars, MyR.SLB_Smin, MyR.SLB_Smax, MyR.SLB_DS, MyR.WL_SLW_Increase, MyR.WL_SLW_Dmax, MyR.WL_SP_Dminus, MyI, P3.Concrete, P3.RebarSteel)
             Else
-                iOK = Redesign_WallSlab_CIRcolTop(Temp_Concrete, LL.Mx, LL.P, FR, LuXR, Rebars, MyR.SLB_Smin, MyR.SLB_Smax, MyR.SLB_DS, MyR.WL_SLW_Increase, MyR.WL_SLW_Dmax, MyR.WL_SP_Dminus, MyI, P3.Concrete, P3.RebarSteel)
-                iOK = Redesign_WallSlab_CIRcolTop(Temp_Concrete, LR.Mx, LR.P, FL, LuXL, Rebars, MyR.SLB_Smin, MyR.SLB_Smax, MyR.SLB_DS, MyR.WL_SLW_Increase, MyR.WL_SLW_Dmax, MyR.WL_SP_Dminus, MyI, P3.Concrete, P3.RebarSteel)
+                iOK = Redesign_WallSlab_CIRcolTop(Temp_Concrete, LL.Mx, LL.P, FL, LuXL, Rebars, MyR.SLB_Smin, MyR.SLB_Smax, MyR.SLB_DS, MyR.WL_SLW_Increase, MyR.WL_SLW_Dmax, MyR.WL_SP_Dminus, MyI, P3.Concrete, P3.RebarSteel)
+                iOK = Redesign_WallSlab_CIRcolTop(Temp_Concrete, LR.Mx, LR.P, FR, LuXR, Rebars, MyR.SLB_Smin, MyR.SLB_Smax, MyR.SLB_DS, MyR.WL_SLW_Increase, MyR.WL_SLW_Dmax, MyR.WL_SP_Dminus, MyI, P3.Concrete, P3.RebarSteel)
             End If
         End If
         If iOK = True Then
