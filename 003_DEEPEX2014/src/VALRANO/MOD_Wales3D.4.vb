@@ -63,6 +63,7 @@ Partial Module MOD_Wales3D
                 Beam.Lb = LudMAX(i)
                 Beam.Lx = LxMAX(i)
                 Beam.Ly = LuyMAX(i)
+                Beam.IncludeWeight = True
 
                 MyWaler.RES(MyN).Lux(i) = LxMAX(i)
                 MyWaler.RES(MyN).Luy(i) = Beam.Ly
@@ -109,8 +110,8 @@ Partial Module MOD_Wales3D
                             End If
                         End If
                     Case 2 'hydraulic inner
-                        ' IncludeWeight is only set before the loop, so after this it stays False
-                        ' for every later point.
+                        ' IncludeWeight is set again at the start of each point, so this False
+                        ' applies to this point only.
                         Beam.IncludeWeight = False
                         Beam.Ly = 0.5
                         Beam.Lx = 0.5
@@ -168,7 +169,7 @@ Partial Module MOD_Wales3D
                                 JointCapM = WLS.JointCapMout_ULT / FS
                                 CapextM = ".out"
                             End If
-                            MyWaler.RES(MyN).MyXML(i).Add_TwoParameterFractionExtended("M", "c.JOINT" & CapextM, "M", "c.Joint.ULT", "", "FS", "STR", "", Math.Round(JointCapM, DS.ProjectInfo.RoundM), "design moment capacity", Math.Round(WLS.JointCapMULT, DS.ProjectInfo.RoundF), 0.0, 0.0, Math.Round(FS, 3))
+                            MyWaler.RES(MyN).MyXML(i).Add_TwoParameterFractionExtended("M", "c.JOINT" & CapextM, "M", "c.Joint.ULT", "", "FS", "STR", "", Math.Round(JointCapM, DS.ProjectInfo.RoundM), "design moment capacity", Math.Round(JointCapM * FS, DS.ProjectInfo.RoundF), 0.0, 0.0, Math.Round(FS, 3))
                         End If
                         Dim RAT As Double
                         ' The joint moment is per beam and unfactored because the capacity was
