@@ -271,7 +271,7 @@ Partial Module MOD_Wales3D
 
 
                         ' angleZ is in degrees here and goes through RAD.
-                        SUPPORT_NODAL_LOAD *= Math.Abs(Math.Cos(WALER_ANGLE - RAD(S3(STRUT_N_ARRAY(K)).angleZ)))
+                        SUPPORT_NODAL_LOAD *= Math.Abs(Math.Cos(RAD(WALER_ANGLE) - RAD(S3(STRUT_N_ARRAY(K)).angleZ)))
 
                         If FrictionReductionMode = 1 Then SUPPORT_NODAL_LOAD *= Math.Tan(deltaInterface * Math.PI / 180)
 
