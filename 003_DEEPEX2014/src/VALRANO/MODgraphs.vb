@@ -184,7 +184,7 @@ Partial Module MODgraphs
                 TXTYADJ = TXTX1 + LETTERS
                 TXTYADJ2 = TXTY1 + TXTY2 * 2
 
-            ElseIf cubeB > 150 * Math.PI / 180 And cubeB < 210 * Math.PI / 180 Then
+            ElseIf cubeB >= 150 * Math.PI / 180 And cubeB < 210 * Math.PI / 180 Then
                 TXTX1 = MidDimX - LETTERS / 2
                 TXTY1 = MidDimY - TXTY2 / 2
                 TXTYADJ = TXTX1 + LETTERS
@@ -345,7 +345,7 @@ Partial Module MODgraphs
 
                     Else
                         TXTX1 = X11 - (LETTERS) / 2
-                        TXTY1 = Y11 - PTickHalf - TXTY2
+                        TXTY1 = Y11 + PTickHalf
                         TXTYADJ = TXTX1 + LETTERS
                         TXTYADJ2 = TXTY0 + TXTY2 * 2
 
@@ -788,6 +788,7 @@ Partial Module MODgraphs
             GRP.AddLine(P1, P4)
             GRP.AddLine(P1, P6)
 
+            GRP.StartFigure()
             GRP.AddLine(P2, P7)
             GRP.AddLine(P2, P8)
             GRP.AddLine(P2, P9)
@@ -816,7 +817,7 @@ Partial Module MODgraphs
             TXTDx = (X11 + X12) / 2
             TXTDy = (Y11 + Y12) / 2
 
-            If x1 = x2 And y1 <> 2 Then
+            If x1 = x2 And y1 <> y2 Then
 
                 ' The vertical case uses the full text width, replacing the half width measured
                 ' above. The label goes left for offsets of zero or more, and right otherwise.
