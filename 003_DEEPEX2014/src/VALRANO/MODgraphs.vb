@@ -495,7 +495,7 @@ Partial Module MODgraphs
 
                     Else
                         TXTX1 = X11 - (LETTERS) / 2
-                        TXTY1 = Y11 - PTickHalf - TXTY2
+                        TXTY1 = Y11 + PTickHalf
                         TXTYADJ = TXTX1 + LETTERS
                         TXTYADJ2 = TXTY0 + TXTY2 * 2
 
