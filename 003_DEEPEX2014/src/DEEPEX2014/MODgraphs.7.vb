@@ -226,7 +226,7 @@ Partial Module MODgraphs
                 X6 = X5 + x4
                 Y6 = Y5 + y4 * 2
 
-            ElseIf THETA3 > 2.6179938779914944 And THETA3 < 3.665191429188092 Then
+            ElseIf THETA3 >= 2.6179938779914944 And THETA3 < 3.665191429188092 Then
                 ' Near the left side the box is half raised so the text stays level with the
                 ' anchor.
                 X5 = x3 - x4 / 2
@@ -467,7 +467,7 @@ Partial Module MODgraphs
                 X6 = X5 + x4
                 Y6 = Y5 + y4 * 2
 
-            ElseIf THETA3 > 2.6179938779914944 And THETA3 < 3.665191429188092 Then
+            ElseIf THETA3 >= 2.6179938779914944 And THETA3 < 3.665191429188092 Then
                 X5 = x3 - x4 / 2
                 Y5 = y3 - y4 / 2
                 X6 = X5 + x4
@@ -717,7 +717,7 @@ Partial Module MODgraphs
                 X6 = X5 + x4
                 Y6 = Y5 + y4 * 2
 
-            ElseIf THETA3 > 2.6179938779914944 And THETA3 < 3.665191429188092 Then
+            ElseIf THETA3 >= 2.6179938779914944 And THETA3 < 3.665191429188092 Then
                 X5 = x3 - x4 / 2
                 Y5 = y3 - y4 / 2
                 X6 = X5 + x4
