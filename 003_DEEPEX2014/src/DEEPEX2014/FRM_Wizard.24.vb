@@ -36,10 +36,10 @@ Partial Public Class FRM_Wizard
 
 
             Dim DoubleValue As Double
-            ' Any value that parses as a number, in the current culture, takes this branch. A
+            ' Any value that parses as a number, with a dot as decimal mark, takes this branch. A
             ' numeric name or description is therefore silently ignored, while true/false values
             ' fall through to the string branch.
-            If Double.TryParse(paramValue, DoubleValue) Then
+            If Double.TryParse(paramValue, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, DoubleValue) Then
 
                 Select Case paramName.ToLower
                     Case "cantd" : val.TXT_CantD.Text = DoubleValue
