@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Globalization
 Namespace DEEPEX2014
 Public Class meshGMSH
 
@@ -21,8 +22,7 @@ Public Class meshGMSH
 
     ''' <summary>
     ''' Corners 0 to 3 are top-left, top-right, bottom-right and bottom-left, and the boundary sides
-    ''' run through them in that order. left and top are kept as the sort origin for collinear
-    ''' overlaps.
+    ''' run through them in that order. left and top are kept as the top-left corner.
     ''' </summary>
     Public Sub New(ByRef left As Double, ByVal bottom As Double, ByVal right As Double, ByVal top As Double, ByVal meshDsoil As Double, ByVal topSurface As FEsurfaces)
 
@@ -381,9 +381,15 @@ Public Class meshGMSH
         nlist.Add(segments(z).n2)
 
         ' The sorted list holds copies, so the new segments below look up points(id) to reuse the
-        ' shared point objects. Example: with (left, top) = (0, 10), ends at x = 0, 4, 2, 6 on y =
-        ' 0 sort to 0, 2, 4, 6 and give pieces 0-2, 2-4 and 4-6.
-        nlist = SortBydistanceWithId(left, top, nlist)
+        ' shared point objects. The list is sorted from one end to find an outer end of the run,
+        ' then sorted again from that outer end. Example: ends at x = 0, 4, 2, 6 on y = 0 sort to
+        ' 6, 4, 2, 0 and give pieces 6-4, 4-2 and 2-0.
+        Dim ex As Double = segments(i).n1.x
+        Dim ey As Double = segments(i).n1.y
+        nlist = SortBydistanceWithId(ex, ey, nlist)
+        ex = nlist(3).x
+        ey = nlist(3).y
+        nlist = SortBydistanceWithId(ex, ey, nlist)
 
         If Math.Round(nlist(1).x, 7) = Math.Round(nlist(2).x, 7) And Math.Round(nlist(1).y, 7) = Math.Round(nlist(2).y, 7) Then
 
@@ -601,7 +607,7 @@ Public Class meshGMSH
 
         ElseIf Math.Abs(D) <= epsilon And Math.Abs(sNum) <= epsilon Then 'If they are collinear.
 
-            If (0 <= dotProduct(w, s) And dotProduct(w, s) <= dotProduct(s, s) Or 0 <= -dotProduct(w, v) And -dotProduct(w, v) <= dotProduct(v, v)) Then
+            If (0 <= dotProduct(w, s) And dotProduct(w, s) <= dotProduct(s, s) Or 0 <= -dotProduct(w, v) And -dotProduct(w, v) <= dotProduct(v, v) Or 0 <= dotProduct(w, s) + dotProduct(v, s) And dotProduct(w, s) + dotProduct(v, s) <= dotProduct(s, s)) Then
                 Return {1} 'Collinear lines.
             Else
                 Return {0} 'Lines are collinear, and do not intersect.
@@ -992,7 +998,7 @@ Public Class meshGMSH
         For i = 0 To points.Count - 1
 
             ' The fourth value is the point's mesh size, and z is always 0.
-            outputfile.WriteLine("Point(" & points(i).id + 1 & ") = {" & points(i).x & ", " & points(i).y & ", " & 0 & ", " & points(i).meshD & "};")
+            outputfile.WriteLine("Point(" & points(i).id + 1 & ") = {" & Convert.ToString(points(i).x, CultureInfo.InvariantCulture) & ", " & Convert.ToString(points(i).y, CultureInfo.InvariantCulture) & ", " & 0 & ", " & Convert.ToString(points(i).meshD, CultureInfo.InvariantCulture) & "};")
 
         Next
 
@@ -1085,22 +1091,31 @@ Public Class meshGMSH
         Next
 
         For i = 0 To meshTrianglesTemp.Count - 1
-            ' A kept triangle may use a dropped node, whose number then maps to 0.
+            ' A kept triangle may use a dropped node, which is then kept after the others.
             If TopSurface.isbelowOrOnSurface(meshTrianglesTemp(i).xc, meshTrianglesTemp(i).yc, 0) Then
 
                 meshtriangles.Add(meshTrianglesTemp(i).clone)
 
                 If nodetrans(meshtriangles(meshtriangles.Count - 1).node1) = 0 Then
+                    meshpoints.Add(meshpointsTemp(meshtriangles(meshtriangles.Count - 1).node1 - 1).clone)
+                    nodetrans(meshtriangles(meshtriangles.Count - 1).node1) = nodecounter
+                    nodecounter = nodecounter + 1
                     xa = meshpointsTemp(meshtriangles(meshtriangles.Count - 1).node1 - 1).x
                     ya = meshpointsTemp(meshtriangles(meshtriangles.Count - 1).node1 - 1).y
                 End If
 
                 If nodetrans(meshtriangles(meshtriangles.Count - 1).node2) = 0 Then
+                    meshpoints.Add(meshpointsTemp(meshtriangles(meshtriangles.Count - 1).node2 - 1).clone)
+                    nodetrans(meshtriangles(meshtriangles.Count - 1).node2) = nodecounter
+                    nodecounter = nodecounter + 1
                     xb = meshpointsTemp(meshtriangles(meshtriangles.Count - 1).node2 - 1).x
                     yb = meshpointsTemp(meshtriangles(meshtriangles.Count - 1).node2 - 1).y
 
                 End If
                 If nodetrans(meshtriangles(meshtriangles.Count - 1).node3) = 0 Then
+                    meshpoints.Add(meshpointsTemp(meshtriangles(meshtriangles.Count - 1).node3 - 1).clone)
+                    nodetrans(meshtriangles(meshtriangles.Count - 1).node3) = nodecounter
+                    nodecounter = nodecounter + 1
                     xc = meshpointsTemp(meshtriangles(meshtriangles.Count - 1).node3 - 1).x
                     yc = meshpointsTemp(meshtriangles(meshtriangles.Count - 1).node3 - 1).y
                 End If
