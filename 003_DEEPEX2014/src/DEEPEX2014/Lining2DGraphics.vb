@@ -233,7 +233,7 @@ Public Class lining2DGraphics
 
         ' The flanges open toward +x. The web's outer face is at -B and its inner face at A.
         Dim B As Double = beam.BM.bf / 2
-        Dim A As Double = -B + beam.BM.tw / 2
+        Dim A As Double = -B + beam.BM.tw
         Dim C = beam.BM.D / 2
         Dim D = beam.BM.D / 2 - beam.BM.tf
 
