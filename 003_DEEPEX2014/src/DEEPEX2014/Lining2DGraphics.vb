@@ -746,30 +746,27 @@ Public Class lining2DGraphics
         Dim pointsExt(Np - 1) As Point
 
         'Ordonnée top clockwise
-        pointsExt(0).X = Midwidth + scalex * (xc - B / 2)
-        pointsExt(0).Y = Midheight - scaley * (yc - H / 2)
-        pointsExt(1).X = Midwidth + scalex * (xc + B / 2)
-        pointsExt(1).Y = Midheight - scaley * (yc - H / 2)
-        pointsExt(2).X = Midwidth + scalex * (xc + B / 2)
-        pointsExt(2).Y = Midheight - scaley * (yc + H / 2)
-        pointsExt(3).X = Midwidth + scalex * (xc - B / 2)
-        pointsExt(3).Y = Midheight - scaley * (yc + H / 2)
+        pointsExt(0).X = Midwidth + scalex * (-B / 2)
+        pointsExt(0).Y = Midheight - scaley * (-H / 2)
+        pointsExt(1).X = Midwidth + scalex * (B / 2)
+        pointsExt(1).Y = Midheight - scaley * (-H / 2)
+        pointsExt(2).X = Midwidth + scalex * (B / 2)
+        pointsExt(2).Y = Midheight - scaley * (H / 2)
+        pointsExt(3).X = Midwidth + scalex * (-B / 2)
+        pointsExt(3).Y = Midheight - scaley * (H / 2)
 
-
-        Dim pathExt As New GraphicsPath(FillMode.Winding)
-        pathExt.AddLines(pointsExt)
 
         Dim pointsint(Np - 1) As Point
 
         'Ordonnée top clockwise
-        pointsint(0).X = Midwidth + scalex * (xc - (B - 2 * tb) / 2)
-        pointsint(0).Y = Midheight - scaley * (yc - (H - 2 * th) / 2)
-        pointsint(1).X = Midwidth + scalex * (xc + (B - 2 * tb) / 2)
-        pointsint(1).Y = Midheight - scaley * (yc - (H - 2 * th) / 2)
-        pointsint(2).X = Midwidth + scalex * (xc + (B - 2 * tb) / 2)
-        pointsint(2).Y = Midheight - scaley * (yc + (H - 2 * th) / 2)
-        pointsint(3).X = Midwidth + scalex * (xc - (B - 2 * tb) / 2)
-        pointsint(3).Y = Midheight - scaley * (yc + (H - 2 * th) / 2)
+        pointsint(0).X = Midwidth + scalex * (-(B - 2 * tb) / 2)
+        pointsint(0).Y = Midheight - scaley * (-(H - 2 * th) / 2)
+        pointsint(1).X = Midwidth + scalex * ((B - 2 * tb) / 2)
+        pointsint(1).Y = Midheight - scaley * (-(H - 2 * th) / 2)
+        pointsint(2).X = Midwidth + scalex * ((B - 2 * tb) / 2)
+        pointsint(2).Y = Midheight - scaley * ((H - 2 * th) / 2)
+        pointsint(3).X = Midwidth + scalex * (-(B - 2 * tb) / 2)
+        pointsint(3).Y = Midheight - scaley * ((H - 2 * th) / 2)
 
 
         ' Outer and inner outlines get the identical rotation and translation, so the wall ring
@@ -795,6 +792,8 @@ Public Class lining2DGraphics
             pointsint(index - 1).Y = -scaley * yc + pointsint(index - 1).Y
         Next
 
+        Dim pathExt As New GraphicsPath(FillMode.Winding)
+        pathExt.AddLines(pointsExt)
         Dim pathint As New GraphicsPath(FillMode.Winding)
         pathint.AddLines(pointsint)
         Dim region As New Region(pathExt)
