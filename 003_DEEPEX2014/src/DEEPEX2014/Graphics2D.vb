@@ -654,28 +654,26 @@ Public Class Graphics2D
 
         Dim p((nf - 1)) As Point
         Dim p1((nf - 1)) As Point
-        p(0).X = Midwidth + scalex * ((xc - (B / 2)))
-        p(0).Y = Midheight - scaley * ((yc - (H / 2)))
+        p(0).X = Midwidth + scalex * ((-(B / 2)))
+        p(0).Y = Midheight - scaley * ((-(H / 2)))
 
-        p(1).X = Midwidth + scalex * ((xc + (B / 2)))
-        p(1).Y = Midheight - scaley * ((yc - (H / 2)))
+        p(1).X = Midwidth + scalex * (((B / 2)))
+        p(1).Y = Midheight - scaley * ((-(H / 2)))
 
-        p(2).X = Midwidth + scalex * ((xc + (B / 2)))
-        p(2).Y = Midheight - scaley * ((yc + (H / 2)))
+        p(2).X = Midwidth + scalex * (((B / 2)))
+        p(2).Y = Midheight - scaley * (((H / 2)))
 
-        p(3).X = Midwidth + scalex * ((xc - (B / 2)))
-        p(3).Y = Midheight - scaley * ((yc + (H / 2)))
-        Dim myGraphicsPath As New GraphicsPath(FillMode.Winding)
-        myGraphicsPath.AddLines(p)
+        p(3).X = Midwidth + scalex * ((-(B / 2)))
+        p(3).Y = Midheight - scaley * (((H / 2)))
         '**
-        p1(0).X = Midwidth + scalex * (xc - (B - 2 * tb) / 2)
-        p1(0).Y = Midheight - scaley * (yc - (H - 2 * th) / 2)
-        p1(1).X = Midwidth + scalex * (xc + (B - 2 * tb) / 2)
-        p1(1).Y = Midheight - scaley * (yc - (H - 2 * th) / 2)
-        p1(2).X = Midwidth + scalex * (xc + (B - 2 * tb) / 2)
-        p1(2).Y = Midheight - scaley * (yc + (H - 2 * th) / 2)
-        p1(3).X = Midwidth + scalex * (xc - (B - 2 * tb) / 2)
-        p1(3).Y = Midheight - scaley * (yc + (H - 2 * th) / 2)
+        p1(0).X = Midwidth + scalex * (-(B - 2 * tb) / 2)
+        p1(0).Y = Midheight - scaley * (-(H - 2 * th) / 2)
+        p1(1).X = Midwidth + scalex * ((B - 2 * tb) / 2)
+        p1(1).Y = Midheight - scaley * (-(H - 2 * th) / 2)
+        p1(2).X = Midwidth + scalex * ((B - 2 * tb) / 2)
+        p1(2).Y = Midheight - scaley * ((H - 2 * th) / 2)
+        p1(3).X = Midwidth + scalex * (-(B - 2 * tb) / 2)
+        p1(3).Y = Midheight - scaley * ((H - 2 * th) / 2)
         '******
         'apply a rotation
         Dim x!, y!
@@ -703,6 +701,8 @@ Public Class Graphics2D
             p1(i - 1).Y = -scaley * yc + p1(i - 1).Y
         Next i
 
+        Dim myGraphicsPath As New GraphicsPath(FillMode.Winding)
+        myGraphicsPath.AddLines(p)
         Dim myGraphicsPath2 As New GraphicsPath(FillMode.Winding)
         myGraphicsPath2.AddLines(p1)
 
