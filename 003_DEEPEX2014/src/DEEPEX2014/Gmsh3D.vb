@@ -572,7 +572,7 @@ Public Class Gmsh3D
             ' steps below see all of them.
             If IgnoreBox = False Then
                 outputfile.WriteLine("//Create box volume:")
-                outputfile.WriteLine("Box(1) = {" & xi & ", " & yi & ", " & zi & ", " & xf - xi & ", " & yf - yi & ", " & zf - zi & "};")
+                outputfile.WriteLine("Box(1) = {" & Convert.ToString(xi, System.Globalization.CultureInfo.InvariantCulture) & ", " & Convert.ToString(yi, System.Globalization.CultureInfo.InvariantCulture) & ", " & Convert.ToString(zi, System.Globalization.CultureInfo.InvariantCulture) & ", " & Convert.ToString(xf - xi, System.Globalization.CultureInfo.InvariantCulture) & ", " & Convert.ToString(yf - yi, System.Globalization.CultureInfo.InvariantCulture) & ", " & Convert.ToString(zf - zi, System.Globalization.CultureInfo.InvariantCulture) & "};")
             End If
 
             outputfile.WriteLine("//combine")
@@ -671,7 +671,7 @@ Public Class Gmsh3D
                 ' With no refinement fields, a constant MathEval field gives every element the
                 ' size lsoil.
                 outputfile.WriteLine(" Field[1] = MathEval;")
-                outputfile.WriteLine("Field[1].F =""" & lsoil & """;")
+                outputfile.WriteLine("Field[1].F =""" & Convert.ToString(lsoil, System.Globalization.CultureInfo.InvariantCulture) & """;")
                 outputfile.WriteLine("Background Field = " & 1 & ";")
                 outputfile.WriteLine("Mesh.CharacteristicLengthExtendFromBoundary = 0;")
                 outputfile.WriteLine("Mesh.CharacteristicLengthFromPoints = 0;")
@@ -722,7 +722,7 @@ Public Class Gmsh3D
 
         For i = 0 To points.Count - 1
 
-            outputfile.WriteLine("Point(" & points(i).id + 1 & ") = {" & points(i).x & ", " & points(i).y & ", " & points(i).z & ", " & 4 & "};")
+            outputfile.WriteLine("Point(" & points(i).id + 1 & ") = {" & Convert.ToString(points(i).x, System.Globalization.CultureInfo.InvariantCulture) & ", " & Convert.ToString(points(i).y, System.Globalization.CultureInfo.InvariantCulture) & ", " & Convert.ToString(points(i).z, System.Globalization.CultureInfo.InvariantCulture) & ", " & 4 & "};")
         Next
 
     End Sub
