@@ -351,12 +351,12 @@ Public Class MeshFieldBox
         ' Writes a Gmsh Box field: size VIn inside the box and VOut outside, with a transition
         ' thickness of 1.
         outputfile.WriteLine("Field[" & id & "] = Box;")
-        outputfile.WriteLine("Field[" & id & "].VIn = " & Vin & ";")
-        outputfile.WriteLine("Field[" & id & "].VOut = " & Vout & ";")
-        outputfile.WriteLine("Field[" & id & "].XMin = " & xmin & ";")
-        outputfile.WriteLine("Field[" & id & "].XMax = " & xmax & ";")
-        outputfile.WriteLine("Field[" & id & "].YMin = " & ymin & ";")
-        outputfile.WriteLine("Field[" & id & "].YMax = " & ymax & ";")
+        outputfile.WriteLine("Field[" & id & "].VIn = " & Vin.ToString(System.Globalization.CultureInfo.InvariantCulture) & ";")
+        outputfile.WriteLine("Field[" & id & "].VOut = " & Vout.ToString(System.Globalization.CultureInfo.InvariantCulture) & ";")
+        outputfile.WriteLine("Field[" & id & "].XMin = " & xmin.ToString(System.Globalization.CultureInfo.InvariantCulture) & ";")
+        outputfile.WriteLine("Field[" & id & "].XMax = " & xmax.ToString(System.Globalization.CultureInfo.InvariantCulture) & ";")
+        outputfile.WriteLine("Field[" & id & "].YMin = " & ymin.ToString(System.Globalization.CultureInfo.InvariantCulture) & ";")
+        outputfile.WriteLine("Field[" & id & "].YMax = " & ymax.ToString(System.Globalization.CultureInfo.InvariantCulture) & ";")
         outputfile.WriteLine("Field[" & id & "].Thickness = " & 1 & ";")
     End Sub
 End Class
