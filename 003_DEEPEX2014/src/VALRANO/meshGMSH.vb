@@ -1022,7 +1022,7 @@ Public Class meshGMSH
             ' stored in file order, and later lookups by number - 1 assume numbering 1, 2, 3 and
             ' so on without gaps.
             If node And linesplit.GetUpperBound(0) = 3 Then
-                meshpointsTemp.Add(New MeshNode(linesplit(0), linesplit(1), linesplit(2), 0))
+                meshpointsTemp.Add(New MeshNode(linesplit(0), Double.Parse(linesplit(1), CultureInfo.InvariantCulture), Double.Parse(linesplit(2), CultureInfo.InvariantCulture), 0))
             ElseIf Not node And linesplit.GetUpperBound(0) = 7 Then
                 ' Type 2 is a three-node triangle. With eight fields, its node numbers are fields
                 ' 5 to 7, after two tags.
