@@ -202,7 +202,7 @@ Partial Module MOD_RCsolver_Calculations
         Public Sub Calculate_Shear_Reinforcement_for_Column(ByRef MyCE As ConcreteElement, ByRef MyXML As MyXML_Result, ByRef MyCode As ConcreteCode, ByRef MyI As ProjectInformation)
 
             Calc_progress_S_Column_Shear_Top = " " & vbNewLine
-            Calc_progress_S_Column_Shear_Top = "********************************" & vbNewLine
+            Calc_progress_S_Column_Shear_Top += "********************************" & vbNewLine
             Calc_progress_S_Column_Shear_Top += "Shear Reinforcement Calculations" & vbNewLine
             Calc_progress_S_Column_Shear_Top += "********************************" & vbNewLine
             Calc_progress_S_Column_Shear_Top += " " & vbNewLine
@@ -223,8 +223,7 @@ Partial Module MOD_RCsolver_Calculations
 
             Dim IsProvided(1) As Boolean
 
-            ' The top section passes MEd_Y as Mu, while the bottom passes MEd_Z. Mu is used only
-            ' on the ACI and CSA path.
+            ' Both sections pass MEd_Y as Mu. Mu is used only on the ACI and CSA path.
             Call Calculate_Shear_Reinforcement_for_Column_Section(MyCE.Sections(1), Calc_progress_S_Column_Shear_Top, MyXML, MyCode, MyI, IsProvided(0), VE2_Top, VE1_Top, NEd_Top, 1, MEd_Y_Top)
 
             'BOTTOM COLUMN ********************************************
@@ -239,9 +238,9 @@ Partial Module MOD_RCsolver_Calculations
             Dim VE1_Bot As Double = Return_VE1(MyCE, 0)
             Dim VE2_Bot As Double = Return_VE2(MyCE, 0)
             Dim NEd_Bot As Double = Return_Ned(MyCE, 0)
-            Dim MEd_Z_Bot As Double = Return_MedZ(MyCE, 0)
+            Dim MEd_Y_Bot As Double = Return_MedY(MyCE, 0)
 
-            Call Calculate_Shear_Reinforcement_for_Column_Section(MyCE.Sections(0), Calc_progress_S_Column_Shear_Bot, MyXML, MyCode, MyI, IsProvided(1), VE2_Bot, VE1_Bot, NEd_Bot, 1, MEd_Z_Bot)
+            Call Calculate_Shear_Reinforcement_for_Column_Section(MyCE.Sections(0), Calc_progress_S_Column_Shear_Bot, MyXML, MyCode, MyI, IsProvided(1), VE2_Bot, VE1_Bot, NEd_Bot, 1, MEd_Y_Bot)
 
             ' Int rounds the positive spacing down, so the stored spacing is never wider than the
             ' computed one. For example, 12.7 becomes 12.
@@ -297,8 +296,8 @@ Partial Module MOD_RCsolver_Calculations
             Dim CRDC, k_shear_beams, pl, SCP, d, bw, Fc, Z, V1, Fcd, VRD1, VRD2, VRDC, VRdmax, Asw, pw_fromSh, VRdc2 As Double
             Dim kt As Double = Return_kt(MyI, MyCode)
 
-            ' The concrete factor here is fixed at 1.5 and does not come from MyCode.gConc.
-            CRDC = Return_CRDC(1.5, TempS, MyI, MyXML)
+            ' The concrete factor here comes from MyCode.gConc.
+            CRDC = Return_CRDC(MyCode.gConc, TempS, MyI, MyXML)
             k_shear_beams = Return_k_shear_beams(MyCE, TempS, MyI, MyXML)
             pl = Return_pl(MyCE, TempS, MyI, MyXML, IsTopSideB)
             SCP = return_SCP(MyCE, TempS, MyI, MyXML, Naxial)
@@ -321,9 +320,9 @@ Partial Module MOD_RCsolver_Calculations
                 VRdc2 = VR_Steel(Asw, Nothing, MyCE.Sh, d, MyI)
                 pw_fromSh = Return_pw_min(MyCE, TempS, MyI, MyXML)
 
-                ' With stirrups the result is the larger of the steel and concrete capacities.
-                ' Without stirrups it is min(VRDC, VRdmax).
-                VRd = Math.Max(VRdc2, VRDC)
+                ' With stirrups the result is the larger of the steel and concrete capacities,
+                ' limited by VRdmax. Without stirrups it is min(VRDC, VRdmax).
+                VRd = Math.Min(Math.Max(VRdc2, VRDC), VRdmax)
 
             End If
 
