@@ -279,6 +279,9 @@ Partial Module Reports
             ' This layout is fixed at 60 px tall and draws only the title, centred between 200 and
             ' width - 150 as in the full layout, in 12 point.
             rect.DrawString(str, font10, System.Drawing.Brushes.Black, CInt((x1 + width - x2) / 2) - CInt(rect.MeasureString(str, font10).Width / 2), height - heightRow * 3 + 8)
+            font10.Dispose()
+            line.Dispose()
+            rect.Dispose()
 
             Return graph
         End Function
