@@ -48,7 +48,9 @@ Partial Public Class Tunnel_Wizard
         If Kb > 0 Then
             Get2pointRadiusArc(X1, Y1, -W / 2, h0 / 2 - H - Hb, -Wb / 2, h0 / 2 - H, 1 / Kb, True, False)
         End If
-        graphicssketch.drawFillPolygon(New Pen(Brushes.Black, 0.1), Brushes.White, X1, Y1, scale, 0, 0)
+        Using outline As New Pen(Brushes.Black, 0.1)
+            graphicssketch.drawFillPolygon(outline, Brushes.White, X1, Y1, scale, 0, 0)
+        End Using
         Dim txt As String
         txt = "W=" & Math.Round(W, GeneralInfo.RoundDX) & GeneralInfo.UnitL
         graphicssketch.drawHorDim(-W / 2, -h0 / 2, W / 2, -h0 / 2, txt, -20 / scale, scale)
@@ -83,6 +85,7 @@ Partial Public Class Tunnel_Wizard
             End If
             txt = "h1=" & Math.Round(CDbl(TXT_SEM_Seq_s_h1.Text), GeneralInfo.RoundDX) & GeneralInfo.UnitL
             graphicssketch.drawVertDim(0, h0 / 2 - TXT_SEM_Seq_s_h1.Text, 0, h0 / 2, txt, 50 / scale, scale)
+            B.Dispose()
         ElseIf CBX_SEM_SH_ExcSteps.SelectedIndex = 2 Then
             Dim B As New Pen(Brushes.Black, 0.1)
             B.DashStyle = Drawing2D.DashStyle.Dash
@@ -94,6 +97,7 @@ Partial Public Class Tunnel_Wizard
             graphicssketch.drawline(B, -Hmax, Hmax, h0 / 2 - TXT_SEM_Seq_d_h2.Text, h0 / 2 - TXT_SEM_Seq_d_h2.Text, scale, scale)
             txt = "h2=" & Math.Round(CDbl(TXT_SEM_Seq_d_h2.Text), GeneralInfo.RoundDX) & GeneralInfo.UnitL
             graphicssketch.drawVertDim(0, h0 / 2 - TXT_SEM_Seq_d_h2.Text, 0, h0 / 2, txt, 80 / scale, scale)
+            B.Dispose()
         End If
         If CHK_useRockbolts.Checked Then drawrockboltsHorseSHoe(graphicssketch, scale)
     End Sub
