@@ -3,7 +3,7 @@ Imports DEEPEX2014.MOD_TiltMeter
 
 ''' <summary>
 ''' Mends of issue 94, group a: tilt meter reading 0 against a custom initial value, a thermistor
-''' with an empty raw value among crack meters, the first entry of the extensometer pair series,
+''' with an empty raw value among crack meters or piezometers, the first entry of the extensometer pair series,
 ''' and the triaxial test minutes, each run on plain input through the program's own routines.
 ''' </summary>
 Public Class Mends94ATests
@@ -37,7 +37,7 @@ Public Class Mends94ATests
     End Sub
 
     <Fact>
-    Public Sub ThermistorWithAnEmptyRawValueDoesNotStopTheCrackMeters()
+    Public Sub ThermistorWithAnEmptyRawValueDoesNotStopTheCrackMetersOrPiezometers()
         ' thermistor with a conversion factor, raw "" in reading 1; crack raw 1 then 2.5:
         ' the crack reading 1 gets 2.5 (an invalid cast aborted the whole collection)
         Dim s As New SensorCollection(False)
@@ -49,6 +49,13 @@ Public Class Mends94ATests
         s.Readings.Add(Reading(New Date(2023, 4, 6), "", "2.5"))
         s.ProcessReadingsCrackMeters()
         Assert.Equal(2.5, s.Readings(1).READ(1).VALUE, 9)
+        ' the same thermistor beside a piezometer (MOD_TiltMeter.5.vb) runs through as well
+        Dim p As New SensorCollection(False)
+        p.Sensors.Add(t)
+        p.Sensors.Add(New SensorChannel With {.TYPE = INI_DATA_SENSOR_TYPE.INI_DATA_SENSOR_TYPE_PIEZOMETER, .Name = "P"})
+        p.Readings.Add(Reading(New Date(2023, 4, 5), "1000", "1"))
+        p.Readings.Add(Reading(New Date(2023, 4, 6), "", "2"))
+        Assert.Null(Record.Exception(Sub() p.ProcessReadingsPiezoMeters()))
     End Sub
 
     <Fact>
