@@ -111,6 +111,7 @@ Module MOD_DetectItems
             DXP = 0.15
             Tol = 100
         End If
+        Dim DXP0 As Double = DXP
 
         Dim DUX As Double = GLXY.ScaleX
         Dim DUY As Double = GLXY.ScaleY
@@ -123,7 +124,7 @@ Module MOD_DetectItems
             Yclose = Yfar - LTOT * Math.Sin(THETA)
             ' DXP is reset for every support to the unit-based value set above. That default
             ' applies to types with no Case.
-            DXP = If(DS.MyInfo.UnitSystem = 2, 0.15, 0.5)
+            DXP = DXP0
             Select Case DS.Supports(i).Type
                 Case 2
                     If (DS.Supports(i).Angle >= 60 And DS.Supports(i).Angle <= 120) Then
