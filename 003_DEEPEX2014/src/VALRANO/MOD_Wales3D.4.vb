@@ -47,7 +47,6 @@ Partial Module MOD_Wales3D
                 NbeamsF = 1.0 / WLS.nBeams
             End If
             Beam.AnB = 90.0
-            Beam.IncludeWeight = True
             Dim FS As Double 'get project safety factor
             FS = GetFS_Structural(MyN, DS)
             ' Service codes work with allowable capacities, so FS = 1 and every later division by
