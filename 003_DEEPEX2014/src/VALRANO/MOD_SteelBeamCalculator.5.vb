@@ -292,6 +292,8 @@ Partial Module MOD_SteelBeamCalculator
                     MyCalc.Add("<row><c><x v='" & Text & "'/></c></row>")
                 End If
 
+                ' The wall limit in uniform compression, kept for the web check below.
+                Dim lambdarWall As Double = lambdar
                 ' Flange compression is judged against the lambdar set in the branch above, so
                 ' composite tubes use the 3.0 limit here.
                 If lambda <= lambdar Then
@@ -353,7 +355,7 @@ Partial Module MOD_SteelBeamCalculator
                 ' Web compression is judged against the wall limit in uniform compression (1.4
                 ' sqrt(E/Fy), or 3.0 sqrt(E/Fy) when composite), and the same lambda is then used for
                 ' the flexure check.
-                If lambda <= If(MyS.IsComposite, 3.0, 1.4) * Math.Sqrt(MyS.E / MyS.Fy) Then
+                If lambda <= lambdarWall Then
                     WebIsCompact = SteelBeam.SteelCompact.Noncompact
                     Text = GREEK_Lamda & " smaller than " & GREEK_Lamda & "r web HSS in compression classified as nonslender, " & RText
                 Else
