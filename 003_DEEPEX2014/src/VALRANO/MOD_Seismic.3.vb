@@ -277,7 +277,6 @@ Partial Module MOD_Seismic
             WaterElevR = DR_R
         End If
 
-        nEXC = UpperLimitBase
         ' Water depth above each ground surface, never negative. Example: water at 5, surface at 3
         ' gives 2.
         DWL = Math.Max(WaterElevL - tVy, 0)
