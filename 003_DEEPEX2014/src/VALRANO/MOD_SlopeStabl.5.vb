@@ -152,13 +152,9 @@ Partial Module MOD_SlopeStabl
                             ' The full force is applied only when the free-length end lies outside
                             ' every slice.
                             If iE < 0 Then S.Slices(iC).Force_GenerateNormalNailForcesToSlices(SupportFORCE, ANGz, DR_Side)
-                        Case 4
+                        Case 4, 5
                             ' Types 4 and 5 always take Fx whatever SUP_Type is, and they keep a
                             ' positive sign.
-                            ANGz = DS.Supports(i).Angle * (PI / 180)
-                            SupportFORCE = DS.Supports(i).Fx(MyN) / DS.Supports(i).S
-                            S.Slices(iC).Force_GenerateNormalNailForcesToSlices(SupportFORCE, ANGz, DR_Side)
-                        Case 5
                             ANGz = DS.Supports(i).Angle * (PI / 180)
                             SupportFORCE = DS.Supports(i).Fx(MyN) / DS.Supports(i).S
                             S.Slices(iC).Force_GenerateNormalNailForcesToSlices(SupportFORCE, ANGz, DR_Side)
