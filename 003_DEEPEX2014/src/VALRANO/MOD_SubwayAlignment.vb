@@ -117,10 +117,6 @@ bks3:
                         movingstationlistspoint.Add(Stationnum)
                         Continue For
                     End If
-                    StartPassFlag = False
-                    arch1 = False
-                    arch2 = False
-                    EndPassFlag = False
                     ' Counts the run of consecutive Shape 1 nodes that ends at selectedpoint. A
                     ' Shape 0 node restarts the count at 0, so the parity of the run picks the arc
                     ' below.
