@@ -16,11 +16,11 @@ Public Class TiltMeterTests
         Return f
     End Function
 
-    Private Shared Function Channel(typ As Integer, Optional name As String = "", Optional header As String = "") As SensorChannel
+    Friend Shared Function Channel(typ As Integer, Optional name As String = "", Optional header As String = "") As SensorChannel
         Return New SensorChannel With {.TYPE = typ, .Name = name, .HEADER_COLUMN_READ = header}
     End Function
 
-    Private Shared Function Reading(d As Date, ParamArray raw() As String) As SensorCompleteReading
+    Friend Shared Function Reading(d As Date, ParamArray raw() As String) As SensorCompleteReading
         Dim r As New SensorCompleteReading With {.MyDate = d}
         For Each v As String In raw
             r.READ.Add(New SensorDataPoint With {.RAW = v})
