@@ -8,29 +8,17 @@ Imports DEEPEX2014.MOD_TiltMeter
 ''' </summary>
 Public Class Mends94ATests
 
-    Private Shared Function Channel(typ As SensorChannel.EnumCHANNELTYPE, name As String) As SensorChannel
-        Return New SensorChannel With {.TYPE = typ, .Name = name}
-    End Function
-
-    Private Shared Function Reading(d As Date, ParamArray raw() As String) As SensorCompleteReading
-        Dim r As New SensorCompleteReading With {.MyDate = d}
-        For Each v As String In raw
-            r.READ.Add(New SensorDataPoint With {.RAW = v})
-        Next
-        Return r
-    End Function
-
     <Fact>
     Public Sub TiltReadingZeroTakesItsDeltaAgainstTheCustomInitialValue()
         ' X channel with custom initial value 1, raw 3 then 4: deltas 2 and 3 (reading 0 was 0)
         Dim s As New SensorCollection(False)
-        Dim x = Channel(SensorChannel.EnumCHANNELTYPE._EnumTiltX, "X")
+        Dim x = TiltMeterTests.Channel(SensorChannel.EnumCHANNELTYPE._EnumTiltX, "X")
         x.UseCustomInitialValue = True
         x.CustomInitialValue = 1.0
         s.Sensors.Add(x)
-        s.Sensors.Add(Channel(SensorChannel.EnumCHANNELTYPE._EnumTiltY, "Y"))
-        s.Readings.Add(Reading(New Date(2023, 4, 5), "3", "0"))
-        s.Readings.Add(Reading(New Date(2023, 4, 6), "4", "0"))
+        s.Sensors.Add(TiltMeterTests.Channel(SensorChannel.EnumCHANNELTYPE._EnumTiltY, "Y"))
+        s.Readings.Add(TiltMeterTests.Reading(New Date(2023, 4, 5), "3", "0"))
+        s.Readings.Add(TiltMeterTests.Reading(New Date(2023, 4, 6), "4", "0"))
         s.ProcessReadingsTiltMeter()
         Assert.Equal(2.0, s.Readings(0).READ(0).DELTA, 9)
         Assert.Equal(3.0, s.Readings(1).READ(0).DELTA, 9)
@@ -41,20 +29,20 @@ Public Class Mends94ATests
         ' thermistor with a conversion factor, raw "" in reading 1; crack raw 1 then 2.5:
         ' the crack reading 1 gets 2.5 (an invalid cast aborted the whole collection)
         Dim s As New SensorCollection(False)
-        Dim t = Channel(SensorChannel.EnumCHANNELTYPE._EnumThermistor, "T")
+        Dim t = TiltMeterTests.Channel(SensorChannel.EnumCHANNELTYPE._EnumThermistor, "T")
         t.UseConversionFactor = True
         s.Sensors.Add(t)
-        s.Sensors.Add(Channel(SensorChannel.EnumCHANNELTYPE._EnumCrack, "C"))
-        s.Readings.Add(Reading(New Date(2023, 4, 5), "1000", "1"))
-        s.Readings.Add(Reading(New Date(2023, 4, 6), "", "2.5"))
+        s.Sensors.Add(TiltMeterTests.Channel(SensorChannel.EnumCHANNELTYPE._EnumCrack, "C"))
+        s.Readings.Add(TiltMeterTests.Reading(New Date(2023, 4, 5), "1000", "1"))
+        s.Readings.Add(TiltMeterTests.Reading(New Date(2023, 4, 6), "", "2.5"))
         s.ProcessReadingsCrackMeters()
         Assert.Equal(2.5, s.Readings(1).READ(1).VALUE, 9)
         ' the same thermistor beside a piezometer (MOD_TiltMeter.5.vb) runs through as well
         Dim p As New SensorCollection(False)
         p.Sensors.Add(t)
-        p.Sensors.Add(New SensorChannel With {.TYPE = INI_DATA_SENSOR_TYPE.INI_DATA_SENSOR_TYPE_PIEZOMETER, .Name = "P"})
-        p.Readings.Add(Reading(New Date(2023, 4, 5), "1000", "1"))
-        p.Readings.Add(Reading(New Date(2023, 4, 6), "", "2"))
+        p.Sensors.Add(TiltMeterTests.Channel(INI_DATA_SENSOR_TYPE.INI_DATA_SENSOR_TYPE_PIEZOMETER, "P"))
+        p.Readings.Add(TiltMeterTests.Reading(New Date(2023, 4, 5), "1000", "1"))
+        p.Readings.Add(TiltMeterTests.Reading(New Date(2023, 4, 6), "", "2"))
         Assert.Null(Record.Exception(Sub() p.ProcessReadingsPiezoMeters()))
     End Sub
 
@@ -63,10 +51,10 @@ Public Class Mends94ATests
         ' two extensometers, raw 2 and 3.5 at reading 0 (VALUEs left stale at 7 and 7), then 3 and 5:
         ' the pair series is 1.5, 2 (its first entry was 7 - 7 = 0)
         Dim s As New SensorCollection(False)
-        s.Sensors.Add(Channel(SensorChannel.EnumCHANNELTYPE._enumExtensometer, "E1"))
-        s.Sensors.Add(Channel(SensorChannel.EnumCHANNELTYPE._enumExtensometer, "E2"))
-        s.Readings.Add(Reading(New Date(2023, 4, 5), "2", "3.5"))
-        s.Readings.Add(Reading(New Date(2023, 4, 6), "3", "5"))
+        s.Sensors.Add(TiltMeterTests.Channel(SensorChannel.EnumCHANNELTYPE._enumExtensometer, "E1"))
+        s.Sensors.Add(TiltMeterTests.Channel(SensorChannel.EnumCHANNELTYPE._enumExtensometer, "E2"))
+        s.Readings.Add(TiltMeterTests.Reading(New Date(2023, 4, 5), "2", "3.5"))
+        s.Readings.Add(TiltMeterTests.Reading(New Date(2023, 4, 6), "3", "5"))
         s.Readings(0).READ(0).VALUE = 7
         s.Readings(0).READ(1).VALUE = 7
         s.ProcessReadingsExtensometers()
