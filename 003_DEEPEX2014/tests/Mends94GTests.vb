@@ -1,18 +1,10 @@
 Imports DEEPEX2014
-Imports DEEPEX2014.MOD_UnitConversions
 
 ''' <summary>
 ''' Mends of issue 94, group g: the bitmap written into report XML and the width of a report text
 ''' label, each run on plain input through the program's own routines.
 ''' </summary>
 Public Class Mends94GTests
-
-    Public Sub New()
-        ' The program's unit tables, as it fills them at start.
-        SetNewUnitConversions(UnitConvert)
-        ' New sections take their first bars from the rebar table.
-        If MOD_Concrete.Rebars Is Nothing Then ReDim MOD_Concrete.Rebars(0)
-    End Sub
 
     <Fact>
     Public Sub ImageWrittenToXmlIsTheBitmapFileAlone()
