@@ -7,18 +7,11 @@ Imports DEEPEX2014
 ''' </summary>
 Public Class Mends92GTests
 
-    ' I-shape strut 12 x 8 on an I-shape waler 12 x 10 (tf 0.5, tw 0.3, T 10.5), Fy 50, strut
-    ' flange perpendicular to the waler web, waler flange restrained over an unbraced 20 ft
+    ' SteelConnectionTests' strut on its waler (T 10.5, Fy 50), waler flange restrained over an
+    ' unbraced 20 ft
     Private Shared Function Connection() As SteelConnection
-        Dim C As New SteelConnection
-        With C
-            .Strut.Type = 0 : .Strut.D = 12 : .Strut.bf = 8 : .Strut.tf = 0.5 : .Strut.tw = 0.4 : .Strut.T = 10.5
-            .Strut.Fy = 50 : .Strut.E = 29000
-            .Beam.Type = 0 : .Beam.D = 12 : .Beam.bf = 10 : .Beam.tf = 0.5 : .Beam.tw = 0.3 : .Beam.T = 10.5
-            .Beam.Fy = 50 : .Beam.E = 29000
-            .StrutAlignment = 1 : .WeldLengthMode = 1
-            .FlangeRestrained = True : .Lunbraced = 20
-        End With
+        Dim C As SteelConnection = SteelConnectionTests.Connection()
+        C.FlangeRestrained = True : C.Lunbraced = 20
         Return C
     End Function
 

@@ -20,7 +20,7 @@ Public Class SteelConnectionTests
 
     ' I-shape strut 12 x 8 (tf 0.5, tw 0.4, T 10.5) on an I-shape waler 12 x 10 (tf 0.5, tw 0.3),
     ' both Fy 50, strut flange perpendicular to the waler web (alignment 1), no base plate
-    Private Shared Function Connection() As SteelConnection
+    Friend Shared Function Connection() As SteelConnection
         Dim C As New SteelConnection
         With C
             .Strut.Type = 0 : .Strut.D = 12 : .Strut.bf = 8 : .Strut.tf = 0.5 : .Strut.tw = 0.4 : .Strut.T = 10.5
