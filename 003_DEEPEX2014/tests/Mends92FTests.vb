@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports DEEPEX2014
 Imports DEEPEX2014.MOD_UnitConversions
 
@@ -30,23 +29,14 @@ Public Class Mends92FTests
         Dim C() As MOD_SteelCodes.Steel_Code = Nothing
         MOD_SteelCodes.Set_SteelDesign_Codes(C)
         Dim EC As MOD_SteelCodes.Steel_Code = C.First(Function(x) x IsNot Nothing AndAlso x.Index = 5)
-        Dim MyI As New MODprojectInfo.ProjectInformation
-        MODprojectInfo.ResetProjectInfo(MyI, 2)
+        Dim MyI As MODprojectInfo.ProjectInformation = SteelBeamTests.Metric()
         Dim ratio = Function(V As Double)
-                        Dim S As New MOD_SteelBeams.SteelBeam
-                        With S
-                            .DES = "IPE300" : .Section = "IPE300" : .Type = 0 : .E = 200000 : .Fy = 275 : .A = 53.81
-                            .D = 30 : .bf = 15 : .tw = 0.71 : .tf = 1.07 : .k = 2.57 : .T = 24.86
-                            .Sxx = 557.1 : .Syy = 80.5 : .Zxx = 628.4 : .Zyy = 125.2 : .Ixx = 8356 : .Iyy = 603.8
-                            .rX = 12.46 : .rY = 3.35 : .rT = 4.0 : .J = 20.12 : .Cw = 125900
-                        End With
                         Dim B As New MOD_SteelBeams.Beam_Check
                         B.Lx = 3 : B.Ly = 3 : B.Lb = 3 : B.Kx = 1 : B.Ky = 1 : B.Cb = 1 : B.CmX = 1 : B.CmY = 1
                         Dim L As New MOD_Loads.BeamLoad
                         L.Vx = V
-                        Dim a() As Object = {S, B, L, MyI, EC, New MOD_XmlResults.MyXML_Result, "", Nothing}
-                        Dim T As Type = GetType(MOD_SteelCodes).Assembly.GetType("DEEPEX2014.MOD_SteelBeamCalculator+SteelBeamCalculator")
-                        T.GetMethod("EC7_Analyze", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Activator.CreateInstance(T), a)
+                        Dim a() As Object = {SteelBeamTests.Ipe300(), B, L, MyI, EC, New MOD_XmlResults.MyXML_Result, "", Nothing}
+                        SteelBeamTests.Run("EC7_Analyze", a)
                         Return CType(a(1), MOD_SteelBeams.Beam_Check).StressCheckV
                     End Function
         Dim positive As Double = ratio(100)
