@@ -15,9 +15,7 @@ Public Class Mends94DTests
         Dim DS As New MOD_DesignSectionClass.DesignSection
         DS.ProjectInfo.Left = -50
         DS.ProjectInfo.Right = 50
-        DS.Staging.Clear()
         DS.Staging.Add(New MOD_StageHolders.StageHolder)
-        DS.Staging(0).S.Clear()
         Dim ST As New MOD_StageClass.Stage
         ST.STRIP_BETA = 45
         DS.Staging(0).S.Add(ST)
