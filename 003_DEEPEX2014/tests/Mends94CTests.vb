@@ -27,7 +27,6 @@ Public Class Mends94CTests
         MyW.UseReinforcement = True
         MyW.W = 0.8 : MyW.S = 1.0 : MyW.Fc = 30
         Dim DS As New MOD_DesignSectionClass.DesignSection
-        DS.ProjectInfo = New MODprojectInfo.ProjectInformation
         MODprojectInfo.ResetProjectInfo(DS.ProjectInfo, 2)
         DS.Staging.Add(New MOD_StageHolders.StageHolder)
         MOD_UnitConversions.SetNewUnitConversions(MOD_UnitConversions.UnitConvert)
