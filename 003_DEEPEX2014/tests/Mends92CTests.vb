@@ -54,11 +54,10 @@ Public Class Mends92CTests
         ' a Tecnopenta file (guide A-C) with rows at 50 and 100 cm: the reading holds 0.5 and 1 m
         ' (an all-zero depth point came first, then the two rows)
         Dim T As String = vbTab
-        Dim path As String = IO.Path.GetTempFileName()
-        IO.File.WriteAllLines(path, {"", "", "", "", "Depth" & T & "100", "Step" & T & "50", "Guide" & T & "Guida A-C",
+        Dim path As String = TiltMeterTests.TempCsv("", "", "", "", "Depth" & T & "100", "Step" & T & "50", "Guide" & T & "Guida A-C",
                                      "Date" & T & "12" & T & "30" & T & "15" & T & "06" & T & "2020", "", "Depth",
                                      "50" & T & "0" & T & "120" & T & "40" & T & "-100" & T & "-30",
-                                     "100" & T & "0" & T & "110" & T & "35" & T & "-90" & T & "-25"})
+                                     "100" & T & "0" & T & "110" & T & "35" & T & "-90" & T & "-25")
         If MOD_InclinoViewer.MySite Is Nothing Then MOD_InclinoViewer.MySite = New MOD_InclinoViewer.Saite()
         Dim I As New MOD_InclinoViewer.Inclino With {.Brand = "Tecnopenta"}
         Dim R(0) As MOD_InclinoViewer.Reading

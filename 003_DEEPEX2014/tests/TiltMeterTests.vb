@@ -10,7 +10,7 @@ Imports DEEPEX2014.MOD_TiltMeter
 ''' </summary>
 Public Class TiltMeterTests
 
-    Private Shared Function TempCsv(ParamArray lines() As String) As String
+    Friend Shared Function TempCsv(ParamArray lines() As String) As String
         Dim f As String = Path.GetTempFileName()
         File.WriteAllLines(f, lines)
         Return f
