@@ -110,6 +110,8 @@ Partial Public Class FRM_DXFview
         ' Update the GUI
         LabelFontSize3.Text = String.Format("Font Size ({0:0.0})", drState3.getProject().settings.baseTxtHt)
 
+        TrackBarSectionIndexProfile.Maximum = drState3.getProject().getCurrentSection().getMaxIndex()
+
         ComboBoxStage.Items.Clear()
         ComboBoxStageProfile.Items.Clear()
 
@@ -186,7 +188,7 @@ Partial Public Class FRM_DXFview
                 drState4.getProject().settings.setFromObject(loadedSettings.view4settings)
             End If
 
-            If loadedSettings.view3layers IsNot Nothing Then
+            If loadedSettings.view4layers IsNot Nothing Then
                 drState4.getProject().entities.layers = drState4.getProject().entities.importLayersList(loadedSettings.view4layers, False, True)
                 ' The right-wall flag is cleared only in this branch, after the layers import and
                 ' after setFromObject.
@@ -605,6 +607,8 @@ RadioButtonLeftW.CheckedChanged
             ' Brings the form's controls back in line with any values the dialog changed.
             initSettingsControls()
         End If
+
+        mfrm.Dispose()
 
     End Sub
     Private Sub TrackBarColumnsSketch_Scroll(ByVal sender As Object, ByVal e As EventArgs) Handles TrackBarColumnsSketch.Scroll
