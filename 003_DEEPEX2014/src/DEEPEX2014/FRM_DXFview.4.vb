@@ -34,8 +34,6 @@ Partial Public Class FRM_DXFview
             Exit Sub
         End If
 
-        flagSaveOnExit = False
-
         Directory.CreateDirectory(tempFold)
         Try
             ' Checked again because the file can disappear while the prompt is open. In that case
@@ -63,6 +61,7 @@ Partial Public Class FRM_DXFview
 
         ' Any I/O error above is swallowed and the window closes anyway. A failure after the first
         ' move leaves the old backup under the .tmp name.
+        flagSaveOnExit = False
         Me.Close()
 
     End Sub
