@@ -105,7 +105,7 @@ Partial Public Class FRM_Diagrams
         ' It scales the reference curves to dx.
         For i = 0 To ST.Count - 1
             ptrNSEC = ST(i).SurfaceL.GetUpperBound(0)
-            H_Base = Math.Max(H_Base, Math.Abs(ST(i).SurfaceL(n).Y - ST(i).SurfaceR(0).Y))
+            H_Base = Math.Max(H_Base, Math.Abs(ST(i).SurfaceL(ptrNSEC).Y - ST(i).SurfaceR(0).Y))
         Next
         ' n is the last filled index, so -1 means no qualifying stage.
         n = -1
@@ -187,13 +187,13 @@ Partial Public Class FRM_Diagrams
                         GR1.MajorGridY = 1
                         GR1.MinorGridY = 1 / 4
                         If yy > 10 Then
-                            GR1.MajorGridX = 5
-                            GR1.MinorGridX = 1
+                            GR1.MajorGridY = 5
+                            GR1.MinorGridY = 1
                         End If
                     Case Is >= 2
                         GR1.Ytitle = "dx (" & MyI.UnitD & ")"
-                        GR1.MajorGridX = 2
-                        GR1.MinorGridX = 0.5
+                        GR1.MajorGridY = 2
+                        GR1.MinorGridY = 0.5
                         If yy > 20 Then
                             GR1.MajorGridY = 10
                             GR1.MinorGridY = 2
