@@ -178,29 +178,30 @@ Partial Public Class FRM_Diagrams
                                 ' GetNumberOfStages() = 4 is scanned over stages 0..4. Only stages
                                 ' whose hydraulic factor was calculated are added.
                                 If .Staging(0).S(k).FShydIsCalculated Then
+                                    Dim n As Integer = If(yc Is Nothing, 0, yc.Length)
                                     '1. DIMENSIONING the vectors
-                                    ReDim Preserve xc(k)
-                                    ' ReDim Preserve grows the arrays up to index k and keeps
-                                    ' earlier entries. After the loop, the arrays end at the last
-                                    ' stage that passed, not at numberOfStages.
-                                    ReDim Preserve yc(k)
+                                    ReDim Preserve xc(n)
+                                    ' ReDim Preserve grows the arrays by one entry and keeps
+                                    ' earlier entries. After the loop, the arrays hold only the
+                                    ' stages that passed.
+                                    ReDim Preserve yc(n)
 
                                     '2.Filling the vectors
-                                    xc(k) = .Staging(0).S(k).FShyd
-                                    yc(k) = k
+                                    xc(n) = .Staging(0).S(k).FShyd
+                                    yc(n) = k
 
                                     '3.Updating the global box
-                                    If (xc(k) < minY) Then 'AGGIORNARE LA BOX GLOBALE
+                                    If (xc(n) < minY) Then 'AGGIORNARE LA BOX GLOBALE
                                         ' The comparison is on the factor (xc) but the stored
                                         ' point is (stage, factor). That matches the curve, which
                                         ' is built with yc as X and xc as Y. So the label lands on
                                         ' the plotted marker.
-                                        minX = yc(k)
-                                        minY = xc(k)
+                                        minX = yc(n)
+                                        minY = xc(n)
                                     End If
-                                    If (xc(k) > maxY) Then 'AGGIORNARE LA BOX GLOBALE
-                                        maxX = yc(k)
-                                        maxY = xc(k)
+                                    If (xc(n) > maxY) Then 'AGGIORNARE LA BOX GLOBALE
+                                        maxX = yc(n)
+                                        maxY = xc(n)
                                     End If
                                 End If
                             Next
@@ -1018,16 +1019,15 @@ Partial Public Class FRM_Diagrams
                                         ' settlement are ment as negative vertical coordiantes! Because the actual
                                         'reference system is clockwise with positive x 
 
-                                        If x(j) < minX Then 'AGGIORNARE LA BOX GLOBALE
-                                            ' The left settlement curve picks its extremes by X,
-                                            ' so its labels mark the leftmost and rightmost
-                                            ' samples together with their settlement. The right
-                                            ' curve below picks them by the settlement value and
-                                            ' uses the second pair.
+                                        If y(j) < minY Then 'AGGIORNARE LA BOX GLOBALE
+                                            ' The left settlement curve picks its extremes by the
+                                            ' settlement value, so its labels mark the least and
+                                            ' greatest settlement. The right curve below does the
+                                            ' same and uses the second pair.
                                             minX = x(j)
                                             minY = y(j)
                                         End If
-                                        If x(j) > maxX Then 'AGGIORNARE LA BOX GLOBALE
+                                        If y(j) > maxY Then 'AGGIORNARE LA BOX GLOBALE
                                             maxX = x(j)
                                             maxY = y(j)
                                         End If
@@ -1069,7 +1069,7 @@ Partial Public Class FRM_Diagrams
                                             'reference system is clockwise with positive x 
 
                                             If y(j) < minY2 Then 'AGGIORNARE LA BOX GLOBALE
-                                                ' Unlike the left curve, the right one picks its
+                                                ' Like the left curve, the right one picks its
                                                 ' extremes by the settlement value, so its labels
                                                 ' mark the least and greatest settlement of that
                                                 ' side.
@@ -2172,8 +2172,8 @@ Partial Public Class FRM_Diagrams
 
                                 End With
 
-                            ' The values come from StressCheckGEO, but the legend prefix below is
-                            ' "R/STR ", the same as in the previous case.
+                            ' The values come from StressCheckGEO, and the legend prefix below is
+                            ' "R/GEO ".
                             Case Reports.lstr(2340)
                                 '###################################################
                                 '##      PROGRESS R-CAP GEO VERSES INSTALLATION STEP    ##
@@ -2216,7 +2216,7 @@ Partial Public Class FRM_Diagrams
                                         '-----------------------------------------------------------
                                         ' GRAPH CURVE PLOTTING
                                         ' -----------------------------------------------------------
-                                        Dim curv2 As correlationControl.GraphCurve = New correlationControl.GraphCurve("R/STR " & generateCurveString(item, -1, k, False), generateCurveColor(), X, y)
+                                        Dim curv2 As correlationControl.GraphCurve = New correlationControl.GraphCurve("R/GEO " & generateCurveString(item, -1, k, False), generateCurveColor(), X, y)
                                         curv2.Width = Me.curveWidth
                                         curv2.Symbol = ZedGraph.SymbolType.Circle
                                         curv2.ShowMarker = True
@@ -2308,14 +2308,14 @@ Partial Public Class FRM_Diagrams
 
                             ' And binds tighter than Or, so this test reads (diag is neither
                             ' Reports.lstr(2303) nor Reports.lstr(2350) And elm is in
-                            ' 0..GetNumberOfWalls) Or (boxDiagram.Text = Reports.lstr(2303) And
+                            ' 0..GetNumberOfWalls) Or (diag = Reports.lstr(2303) And
                             ' supportExists(item, elm)). The filter in the per-element loop above
-                            ' is grouped the same way, with diag in both alternatives there. VB
+                            ' is grouped the same way, with diag in both alternatives too. VB
                             ' And and Or do not short-circuit, so GetNumberOfWalls and
                             ' supportExists are evaluated for every element whichever side
                             ' decides. When the whole test is False, the ElseIf further down takes
                             ' Reports.lstr(2350) with WallElementsExists.
-                            If diag <> Reports.lstr(2303) And diag <> Reports.lstr(2350) And elm >= 0 And elm <= MOD_3D_Project.Project3D.DesignSections(item).GetNumberOfWalls Or (boxDiagram.Text = Reports.lstr(2303) And supportExists(item, elm)) Then
+                            If diag <> Reports.lstr(2303) And diag <> Reports.lstr(2350) And elm >= 0 And elm <= MOD_3D_Project.Project3D.DesignSections(item).GetNumberOfWalls Or (diag = Reports.lstr(2303) And supportExists(item, elm)) Then
 
                                 ' The stage k selects the second index of the two-dimensional
                                 ' result arrays below, written as (row, k).
