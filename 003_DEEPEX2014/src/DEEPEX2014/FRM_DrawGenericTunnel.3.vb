@@ -240,8 +240,8 @@ Partial Friend Class FRM_DrawGenericTunnel
                     Next
                 Next
             End If
-            mouselocation.X = CInt(e.X - 0.5)
-            mouselocation.Y = CInt(e.Y - 0.5)
+            mouselocation.X = e.X
+            mouselocation.Y = e.Y
             cadx.Text = "x:" & x
             cady.Text = "y:" & y
 
@@ -265,7 +265,7 @@ Partial Friend Class FRM_DrawGenericTunnel
                     Me.Cursor = Cursors.Cross
                     DrawWindow.Focus()
                 ElseIf ShowLine = True And DrawLine = True And arc1counter = 2 _
-               And TempPolyline2.x <> TempPolyline.x And TempPolyline2.y <> TempPolyline.y Then
+               And (TempPolyline2.x <> TempPolyline.x Or TempPolyline2.y <> TempPolyline.y) Then
                     Dim TEMPARC = New userSegment(TempPolyline2.x, TempPolyline2.y, TempPolyline.x, TempPolyline.y, Arcsetter)
                     getEditedPoly.pointlist(getEditedPoly.pointlist.Count - 1) = TEMPARC
                 End If
@@ -355,13 +355,13 @@ Partial Friend Class FRM_DrawGenericTunnel
                 imagemove = True
 
             Else
+                Dragpoint = New List(Of Int32)
+                dragpoint2 = New List(Of Int32)
+                Usersegmentlist = New List(Of userSegment)
+                dragpoint3 = True
+                dragpointPointCounter = 0
+                dragpointPointCounter2 = 0
                 If GenericTunTemp.ExPolUser.pointlist.Count > 1 Then
-                    Dragpoint = New List(Of Int32)
-                    dragpoint2 = New List(Of Int32)
-                    Usersegmentlist = New List(Of userSegment)
-                    dragpoint3 = True
-                    dragpointPointCounter = 0
-                    dragpointPointCounter2 = 0
                     For i = 0 To GenericTunTemp.ExPolUser.pointlist.Count - 1
                         If Math.Sqrt((x - GenericTunTemp.ExPolUser.pointlist(i).x) ^ 2 + (y - GenericTunTemp.ExPolUser.pointlist(i).y) ^ 2) < exclusion Then
                             Dragpoint.Add(i)
@@ -377,23 +377,23 @@ Partial Friend Class FRM_DrawGenericTunnel
                         End If
                     Next
                 End If
-            End If
-            For j = 0 To GenericTunTemp.IntPolUser.Count - 1
-                ' Records the count before scanning polyline j, so only its first hit increments
-                ' the counter.
-                dragpointPointCounter2 = dragpointPointCounter
-                For i = 0 To GenericTunTemp.IntPolUser(j).pointlist.Count - 1
-                    If Math.Sqrt((x - GenericTunTemp.IntPolUser(j).pointlist(i).x) ^ 2 + (y - GenericTunTemp.IntPolUser(j).pointlist(i).y) ^ 2) < exclusion Then
-                        Dragpoint.Add(i)
-                        dragpoint2.Add(j)
-                        Usersegmentlist.Add(GenericTunTemp.IntPolUser(j).pointlist(i))
-                        If dragpointPointCounter2 = dragpointPointCounter Then
-                            dragpointPointCounter += 1
-                        End If
+                For j = 0 To GenericTunTemp.IntPolUser.Count - 1
+                    ' Records the count before scanning polyline j, so only its first hit
+                    ' increments the counter.
+                    dragpointPointCounter2 = dragpointPointCounter
+                    For i = 0 To GenericTunTemp.IntPolUser(j).pointlist.Count - 1
+                        If Math.Sqrt((x - GenericTunTemp.IntPolUser(j).pointlist(i).x) ^ 2 + (y - GenericTunTemp.IntPolUser(j).pointlist(i).y) ^ 2) < exclusion Then
+                            Dragpoint.Add(i)
+                            dragpoint2.Add(j)
+                            Usersegmentlist.Add(GenericTunTemp.IntPolUser(j).pointlist(i))
+                            If dragpointPointCounter2 = dragpointPointCounter Then
+                                dragpointPointCounter += 1
+                            End If
 
-                    End If
+                        End If
+                    Next
                 Next
-            Next
+            End If
         ElseIf e.Button = Windows.Forms.MouseButtons.Middle Then
             moveInsideDrawWindow = True
             ' Grab point for panning, read by MouseMove while the middle button is held.
