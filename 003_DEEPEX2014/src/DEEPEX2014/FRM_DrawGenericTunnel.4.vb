@@ -190,7 +190,7 @@ Partial Class FRM_DrawGenericTunnel
                         Button15.BackgroundImage = My.Resources.selectiontool
                         SelectTool = False
                         Button2.Enabled = True
-                        If GenericTunTemp.ExPolUser.pointlist.Item(getEditedPoly.pointlist.Count - 1).x <> GenericTunTemp.ExPolUser.pointlist.Item(0).x And GenericTunTemp.ExPolUser.pointlist.Item(getEditedPoly.pointlist.Count - 1).y <> GenericTunTemp.ExPolUser.pointlist.Item(0).y Then GenericTunTemp.ExPolUser.pointlist.Add(New userSegment(x, y))
+                        If GenericTunTemp.ExPolUser.pointlist.Item(GenericTunTemp.ExPolUser.pointlist.Count - 1).x <> GenericTunTemp.ExPolUser.pointlist.Item(0).x Or GenericTunTemp.ExPolUser.pointlist.Item(GenericTunTemp.ExPolUser.pointlist.Count - 1).y <> GenericTunTemp.ExPolUser.pointlist.Item(0).y Then GenericTunTemp.ExPolUser.pointlist.Add(New userSegment(x, y))
                         ShowLine = True
                         DrawLine = True
                         Button7.BackColor = Color.SteelBlue
