@@ -31,13 +31,15 @@ Partial Friend Class FRM_DrawGenericTunnel
             ' digits further down.
             If GenericTunTemp.IntPolUser.Count > 0 Then
 
+                Dim savedEditingPoly As Integer = EditingPoly
                 For E1 = 0 To GenericTunTemp.IntPolUser.Count - 1
-                    ' EditingPoly is left at the last interior index after this loop.
+                    ' EditingPoly is restored to its previous value after this loop.
                     EditingPoly = E1
                     If GenericTunTemp.IntPolUser(EditingPoly).isHighlighted = True Then 'Intpoluser
                         GenericTunTemp.IntPolUser(EditingPoly).pointlist.Clear()
                     End If
                 Next
+                EditingPoly = savedEditingPoly
 
             End If
 
@@ -167,7 +169,7 @@ Partial Friend Class FRM_DrawGenericTunnel
                 ' The sign is held apart from the digits and applied after parsing: pointstringX
                 ' "12.5" with minusx "-" gives Pointx = -12.5. An empty string counts as 0, so
                 ' typing "5," then Enter places (5, 0).
-                Pointx = Convert.ToDouble(Convert.ToDecimal(pointstringX))
+                Pointx = Convert.ToDouble(Convert.ToDecimal(pointstringX, Globalization.CultureInfo.InvariantCulture))
 
 
             Else
@@ -176,7 +178,7 @@ Partial Friend Class FRM_DrawGenericTunnel
             End If
 
             If pointstringY IsNot "" Then
-                PointY = Convert.ToDouble(Convert.ToDecimal(pointstringY))
+                PointY = Convert.ToDouble(Convert.ToDecimal(pointstringY, Globalization.CultureInfo.InvariantCulture))
 
             Else
                 PointY = 0
@@ -576,7 +578,7 @@ Partial Friend Class FRM_DrawGenericTunnel
                 getEditedPoly().pointlist.RemoveAt(1)
 
             End If
-            If insidewindow = False Then
+            If insidewindow = False And getEditedPoly().pointlist.Count > 0 Then
                 getEditedPoly().pointlist.RemoveAt(0)
             End If
         End If
@@ -711,7 +713,7 @@ Partial Friend Class FRM_DrawGenericTunnel
             cadpointcoordinates = " (x" + "1" + ",y" + "1" + ")"
         ElseIf insidewindow = False And arc1counter = 1 Then
 
-            Dim Countpointlist As Integer = getEditedPoly().pointlist.Count - 1
+            Dim Countpointlist As Integer = getEditedPoly().pointlist.Count
 
             Dim Pointcounttostring As String = Countpointlist.ToString
 
