@@ -314,7 +314,11 @@ Partial Class FRM_DrawGenericTunnel
                     CadPoint.Text = Cadpointstring + minusx + pointstringX + " ," + cadpointcoordinates
                 End If
             ElseIf GenericTunTemp.ExPolUser.pointlist.Count > 2 And insidewindow = False Then
-                If DrawingTool = "Line" Then
+                If GenericTunTemp.ExPolUser.pointlist(GenericTunTemp.ExPolUser.pointlist.Count - 1).x = GenericTunTemp.ExPolUser.pointlist(0).x And GenericTunTemp.ExPolUser.pointlist(GenericTunTemp.ExPolUser.pointlist.Count - 1).y = GenericTunTemp.ExPolUser.pointlist(0).y Then
+                    CadPoint.Location = mouselocation
+                    CadPoint.Text = "Loop already closed"
+                    errormessage = True
+                ElseIf DrawingTool = "Line" Then
                     GenericTunTemp.ExPolUser.pointlist.Add(GenericTunTemp.ExPolUser.pointlist(0))
                     DrawLine = False
                     TurnOff()
@@ -588,11 +592,17 @@ Partial Class FRM_DrawGenericTunnel
         CADengine.imagesee()
 
     End Sub
+    Private hoverTip As ToolTip
+    Private Function NewHoverTip() As ToolTip
+        If hoverTip IsNot Nothing Then hoverTip.Dispose()
+        hoverTip = New ToolTip
+        Return hoverTip
+    End Function
     Private Sub RichTextBoxArc(sender As Object, e As EventArgs) Handles Button4.MouseHover
 
         ' Delays are in milliseconds: the tip shows after 1 s and hides after 8 s. ShowAlways lets
         ' it appear even when the form is not active.
-        Dim tip As New ToolTip
+        Dim tip As ToolTip = NewHoverTip()
         tip.UseFading = False
         tip.UseAnimation = False
         tip.IsBalloon = False
@@ -612,7 +622,7 @@ Partial Class FRM_DrawGenericTunnel
     End Sub
     Private Sub RichTextBoxLine(sender As Object, e As EventArgs) Handles Button3.MouseHover
 
-        Dim tip As New ToolTip
+        Dim tip As ToolTip = NewHoverTip()
         tip.UseFading = False
         tip.UseAnimation = False
         tip.IsBalloon = False
@@ -625,7 +635,7 @@ Partial Class FRM_DrawGenericTunnel
     End Sub
     Private Sub RichTextBoxOrtho(sender As Object, e As EventArgs) Handles Button10.MouseHover
 
-        Dim tip As New ToolTip
+        Dim tip As ToolTip = NewHoverTip()
         tip.UseFading = False
         tip.UseAnimation = False
         tip.IsBalloon = False
@@ -637,7 +647,7 @@ Partial Class FRM_DrawGenericTunnel
         tip.SetToolTip(Button10, "Ortho : input will be automaticaly changed to horizontial and vertical (from last point)")
     End Sub
     Private Sub RichTextBoxSnap(sender As Object, e As EventArgs) Handles Button11.MouseHover
-        Dim tip As New ToolTip
+        Dim tip As ToolTip = NewHoverTip()
         tip.UseFading = False
         tip.UseAnimation = False
         tip.IsBalloon = False
@@ -650,7 +660,7 @@ Partial Class FRM_DrawGenericTunnel
     End Sub
     Private Sub RichTextBoxArcCenter(sender As Object, e As EventArgs) Handles Button5.MouseHover
 
-        Dim tip As New ToolTip
+        Dim tip As ToolTip = NewHoverTip()
         tip.UseFading = False
         tip.UseAnimation = False
         tip.IsBalloon = False
@@ -664,7 +674,7 @@ Partial Class FRM_DrawGenericTunnel
     Private Sub RichTextBoxArc3points(sender As Object, e As EventArgs) Handles Button9.MouseHover
 
 
-        Dim tip As New ToolTip
+        Dim tip As ToolTip = NewHoverTip()
         tip.UseFading = False
         tip.UseAnimation = False
         tip.IsBalloon = False
@@ -679,7 +689,7 @@ Partial Class FRM_DrawGenericTunnel
     Private Sub RichTextBox12(sender As Object, e As EventArgs) Handles Button19.MouseHover
 
 
-        Dim tip As New ToolTip
+        Dim tip As ToolTip = NewHoverTip()
         tip.UseFading = False
         tip.UseAnimation = False
         tip.IsBalloon = False
@@ -693,7 +703,7 @@ Partial Class FRM_DrawGenericTunnel
     Private Sub RichTextBox2(sender As Object, e As EventArgs) Handles Button7.MouseHover
 
 
-        Dim tip As New ToolTip
+        Dim tip As ToolTip = NewHoverTip()
         tip.UseFading = False
         tip.UseAnimation = False
         tip.IsBalloon = False
@@ -706,7 +716,7 @@ Partial Class FRM_DrawGenericTunnel
     End Sub
     Private Sub RichTextBox3(sender As Object, e As EventArgs) Handles Button8.MouseHover
 
-        Dim tip As New ToolTip
+        Dim tip As ToolTip = NewHoverTip()
         tip.UseFading = False
         tip.UseAnimation = False
         tip.IsBalloon = False
@@ -719,7 +729,7 @@ Partial Class FRM_DrawGenericTunnel
 
     End Sub
     Private Sub RichTextBox4(sender As Object, e As EventArgs) Handles Button6.MouseHover
-        Dim tip As New ToolTip
+        Dim tip As ToolTip = NewHoverTip()
         tip.UseFading = False
         tip.UseAnimation = False
         tip.IsBalloon = False
@@ -732,7 +742,7 @@ Partial Class FRM_DrawGenericTunnel
     End Sub
     Private Sub RichTextBox5(sender As Object, e As EventArgs) Handles Button15.MouseHover
 
-        Dim tip As New ToolTip
+        Dim tip As ToolTip = NewHoverTip()
         tip.UseFading = False
         tip.UseAnimation = False
         tip.IsBalloon = False
@@ -744,7 +754,7 @@ Partial Class FRM_DrawGenericTunnel
         tip.SetToolTip(Button15, "Select points or segment using mouse input")
     End Sub
     Private Sub RichTextBox6(sender As Object, e As EventArgs) Handles NewPoint.MouseHover
-        Dim tip As New ToolTip
+        Dim tip As ToolTip = NewHoverTip()
         tip.UseFading = False
         tip.UseAnimation = False
         tip.IsBalloon = False
@@ -757,7 +767,7 @@ Partial Class FRM_DrawGenericTunnel
     End Sub
     Private Sub RichTextBox7(sender As Object, e As EventArgs) Handles Button2.MouseHover
 
-        Dim tip As New ToolTip
+        Dim tip As ToolTip = NewHoverTip()
         tip.UseFading = False
         tip.UseAnimation = False
         tip.IsBalloon = False
@@ -771,7 +781,7 @@ Partial Class FRM_DrawGenericTunnel
     End Sub
     Private Sub RichTextBox8(sender As Object, e As EventArgs) Handles Button12.MouseHover
 
-        Dim tip As New ToolTip
+        Dim tip As ToolTip = NewHoverTip()
         tip.UseFading = False
         tip.UseAnimation = False
         tip.IsBalloon = False
@@ -784,7 +794,7 @@ Partial Class FRM_DrawGenericTunnel
     End Sub
     Private Sub RichTextBox9(sender As Object, e As EventArgs) Handles Button20.MouseHover
 
-        Dim tip As New ToolTip
+        Dim tip As ToolTip = NewHoverTip()
         tip.UseFading = False
         tip.UseAnimation = False
         tip.IsBalloon = False
