@@ -13,7 +13,7 @@ Partial Class FRM_DrawGenericTunnel
     Inherits System.Windows.Forms.Form
 
     Private Sub RichTextBox10(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button14.MouseHover
-        Dim toolTip1 As New System.Windows.Forms.ToolTip()
+        Static toolTip1 As New System.Windows.Forms.ToolTip()
         ' Set up the ToolTip text.
         toolTip1.UseFading = False
         toolTip1.UseAnimation = False
@@ -30,7 +30,7 @@ Partial Class FRM_DrawGenericTunnel
 
     End Sub
     Private Sub RichTextBox13(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button13.MouseHover
-        Dim toolTip1 As New System.Windows.Forms.ToolTip()
+        Static toolTip1 As New System.Windows.Forms.ToolTip()
         ' Set up the ToolTip text.
         toolTip1.UseFading = False
         toolTip1.UseAnimation = False
@@ -44,7 +44,7 @@ Partial Class FRM_DrawGenericTunnel
 
     End Sub
     Private Sub RichTextBox16(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button16.MouseHover
-        Dim toolTip1 As New System.Windows.Forms.ToolTip()
+        Static toolTip1 As New System.Windows.Forms.ToolTip()
         ' Set up the ToolTip text.
         toolTip1.UseFading = False
         toolTip1.UseAnimation = False
@@ -59,21 +59,22 @@ Partial Class FRM_DrawGenericTunnel
     End Sub
     Private Sub ImportDXf_Click(sender As Object, e As EventArgs) Handles Button17.Click
 
-        Dim file As OpenFileDialog = New OpenFileDialog
+        Using file As OpenFileDialog = New OpenFileDialog
 
-        file.Title = "Please select an image file."
+            file.Title = "Please select an image file."
 
-        ' Cancelling or closing the dialog leaves imagename unchanged and loads nothing.
-        If file.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            ' imagename is set before the load, so it holds the chosen path even if loading
-            ' throws.
-            imagename = file.FileName
+            ' Cancelling or closing the dialog leaves imagename unchanged and loads nothing.
+            If file.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                ' imagename is set before the load, so it holds the chosen path even if loading
+                ' throws.
+                imagename = file.FileName
 
-            Dim dxf1 As DxfDocument
-            ' netDxf reads the chosen file as a DXF drawing, whatever the dialog title says.
-            dxf1 = DxfDocument.Load(file.FileName)
+                Dim dxf1 As DxfDocument
+                ' netDxf reads the chosen file as a DXF drawing, whatever the dialog title says.
+                dxf1 = DxfDocument.Load(file.FileName)
 
-        End If
+            End If
+        End Using
     End Sub
 End Class
 End Namespace
