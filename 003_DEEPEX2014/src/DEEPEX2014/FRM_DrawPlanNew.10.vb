@@ -263,6 +263,7 @@ Partial Public Class FRM_DrawPlanNew
                         WizardDeepEX3D.GenerateGeotechSectionsAlongSubwayLine(P3.UtilityLines(obj.valUtilityLines(0)), 0, 0, P3)
                     End If
                     If (a.Gen3D = True) Then
+                        WizardDeepEX3D.Generate3DItemsFromSubwayLine(P3.UtilityLines(obj.valUtilityLines(0)), P3, False, True)
                         UpdateTBCStages()
                     End If
                     ' Building damage is recalculated for this utility line only, and only when
@@ -501,9 +502,12 @@ Partial Public Class FRM_DrawPlanNew
                     End If
                 ElseIf (obj.valBasementWalls IsNot Nothing) Then
                     If (obj.valBasementWalls.Count > 0) Then
-                        ' A single detected basement wall returns without opening an editor. The
+                        ' A single detected basement wall opens its editor directly. The
                         ' pick list is only offered for two or more.
                         If (obj.valBasementWalls.Count = 1) Then
+                            Dim C = obj.valBasementWalls(0)
+                            Dim a = New FRM_BasementWall(P3.BasementWalls(C), P3)
+                            Invalidate()
                             Return
                         Else 'user selection
                             Dim nVal As List(Of String) = BasementWall.ReturnListOfItems(P3.BasementWalls, obj.valBasementWalls)
