@@ -149,6 +149,7 @@ Partial Public Class FRM_DrawPlanNew
                             Case Else
                                 cmdTxt = "Select next point of subway station"
                         End Select
+                    Case 0
                     Case Else
                         cmdTxt = "Select next point of subway station"
                 End Select
