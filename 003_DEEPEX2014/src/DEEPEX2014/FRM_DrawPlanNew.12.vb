@@ -307,6 +307,7 @@ Partial Public Class FRM_DrawPlanNew
                     Dim ACurrentStages As Integer = TBC_Stages.SelectedIndex
                     ACurrentStages = Math.Max(ACurrentStages, 0)
 
+                    MyBackUp.BackUpProject(P3, 34, Nothing)
                     ' Both cases pass the tag of the strut clicked second. Licci2Truss also passes
                     ' the tag of the strut clicked first, so both ends are tied to struts.
                     Select Case tempStrut3D.GENERALTYPE
@@ -321,7 +322,6 @@ Partial Public Class FRM_DrawPlanNew
 
                     Dim AmaxStruts3D As Integer = Project3D.Struts3D.Count - 1
                     tempStrut3D.GENERALTYPE = 0
-                    MyBackUp.BackUpProject(P3, 34, Nothing)
 
                     Dim FRM_3DStruts As New FRM_3DStruts(AmaxStruts3D, P3.Struts3D, P3)
 
@@ -462,6 +462,7 @@ WOUT:
 
                     tempStrut3D.UseWaleN1 = True
                     tempStrut3D.WL1_Index = Mindex
+                    tempStrut3D.WL1_TAG = P3.WaleSegments(Mindex).Tag
                     tempStrut3D.N1 = P3.WaleSegments(Mindex).N2
 
                     tempStrut3D.OFFset1 = Math.Round(offset2, 3)
@@ -522,14 +523,14 @@ WOUT:
             tempStrut3D.Luser = CDbl(Math.Sqrt(((MyClickedX(0) - MyClickedX(1)) ^ 2 + (MyClickedY(0) - MyClickedY(1)) ^ 2))) - (tempWL1.Return_MyPlanWidth(P3.WaleSections, P3.HydraulicWalers, tempWL1.WL_Index, P3, True) / Math.Abs(Math.Cos(hAngle)))
 
 
-            ' The incline comes from the wale Z less the footing's z(0)+T over the plan length.
-            ' For example, 10 less 7 over 4.6 gives about 33.1 degrees.
+            ' The incline comes from the footing's z(0)+T less the wale Z over the plan length.
+            ' For example, 7 less 10 over 4.6 gives about -33.1 degrees.
             Dim tempFootIndex As Integer = Footing.ReturnDetectedFootingIndex(P3.Footings, MyClickedX(1), MyClickedY(1), StageIndex, MouseCur.X, MouseCur.Y)
             If tempFootIndex >= 0 Then
                 Dim tempZftng = P3.Footings(tempFootIndex).z(0) + P3.Footings(tempFootIndex).T
                 Dim tempzWL1 = tempWL1.Z
 
-                tempStrut3D.AngleZ = DEG(Math.Atan((tempzWL1 - tempZftng) / tempStrut3D.Luser))
+                tempStrut3D.AngleZ = DEG(Math.Atan((tempZftng - tempzWL1) / tempStrut3D.Luser))
 
             End If
 
