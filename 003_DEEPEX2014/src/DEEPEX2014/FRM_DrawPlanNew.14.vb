@@ -68,7 +68,7 @@ Partial Public Class FRM_DrawPlanNew
         End If
         If (detSet.valDETstr3D IsNot Nothing) Then
             Dim struIndex As Integer = detSet.valDETstr3D(0)
-            msg = msg & "Strut section properties will be replaced by optimization."
+            msg = "Strut section properties will be replaced by optimization."
             msg = msg + "Would you like to optimize strut " & P3.Struts3D(struIndex).Name & "?"
             If vbYes = MsgBox(msg, vbYesNo, MyProgName & ":  Warning") Then
                 Dim DS_index As Integer = 0
@@ -309,7 +309,8 @@ Partial Public Class FRM_DrawPlanNew
         Dim lastindex As Integer = WallPerimeterNames.Count - 1
         Dim selForm As New FRM_SelectFromList(WallPerimeterNames, lastindex, "Select wall perimeter to add segment to")
         ' A cancelled selection leaves newSegindex at 0, and the segments go to the first wall
-        ' perimeter.
+        ' perimeter. With no wall perimeters, a cancelled selection adds no segment and only
+        ' redraws.
         If selForm.val >= 0 Then
             newSegindex = selForm.val
             ' The extra list entry "New wall perimeter" has index WallPerimeters.Count, so a
@@ -319,6 +320,9 @@ Partial Public Class FRM_DrawPlanNew
                 newWP.Name = "Wall perimeter " & CStr(newSegindex)
                 P3.WallPerimeters.Add(newWP)
             End If
+        ElseIf P3.WallPerimeters.Count = 0 Then
+            UpdateDrawing(True)
+            Exit Sub
         End If
         Dim I10 As Integer
 
@@ -354,11 +358,11 @@ Partial Public Class FRM_DrawPlanNew
             Dim F2 As New FRM_3dWallSegment(P3.WallPerimeters(newSegindex).SEGS(I9), newSegindex, I9, TBC_Stages.SelectedIndex)
             If F2.GetVals = True Then
                 For I As Integer = I10 + 1 To P3.WallPerimeters(newSegindex).SEGS.Count - 1
-                    With P3.WallPerimeters(newSegindex).SEGS(I9)
+                    With P3.WallPerimeters(newSegindex).SEGS(I)
                         If .DoNotLinkToDesignSection = False Then
-                            .DSindex = P3.WallPerimeters(newSegindex).SEGS(I10).DSindex
-                            .WallIndex = P3.WallPerimeters(newSegindex).SEGS(I10).WallIndex
-                            .UseCustomDS = P3.WallPerimeters(newSegindex).SEGS(I10).UseCustomDS
+                            .DSindex = P3.WallPerimeters(newSegindex).SEGS(I9).DSindex
+                            .WallIndex = P3.WallPerimeters(newSegindex).SEGS(I9).WallIndex
+                            .UseCustomDS = P3.WallPerimeters(newSegindex).SEGS(I9).UseCustomDS
                         End If
                     End With
                 Next
