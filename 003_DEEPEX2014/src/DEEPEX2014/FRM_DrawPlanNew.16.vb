@@ -22,7 +22,7 @@ Partial Public Class FRM_DrawPlanNew
     End Sub
 
     Private Sub DeactivateSupportPrevious_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MNU_DeactPreviousStage.Click
-        Handle_Activate_Deactivate(Math.Max(TBC_Stages.SelectedIndex, 0), 0, False, Project3D)
+        Handle_Activate_Deactivate(Math.Max(TBC_Stages.SelectedIndex - 1, 0), 0, False, Project3D)
     End Sub
 
     Private Sub DeactivateSupport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeactivateSupport.Click
@@ -54,8 +54,8 @@ Partial Public Class FRM_DrawPlanNew
         Dim mySTRlist As List(Of Integer) = objSelected.valDETstr3D
         Dim myWALlist As List(Of Integer) = objSelected.valDETwales3D
 
-        ' Or does not short-circuit, so both lists must be non-Nothing before Count is read.
-        If mySTRlist.Count > 0 Or myWALlist.Count > 0 Then
+        ' Either list may be Nothing, so each is checked before its Count is read.
+        If (mySTRlist IsNot Nothing AndAlso mySTRlist.Count > 0) OrElse (myWALlist IsNot Nothing AndAlso myWALlist.Count > 0) Then
             Dim LowestLevel As Double = Project3D_Deep.Return_3D_LowestLevel(mystage, Project3D.WaleSegments, Project3D.D3_CurrentLevel, Project3D)
             Dim li As New FRM_3D_LevelReplicator(LowestLevel, Project3D.D3_Levels)
         Else
@@ -203,8 +203,9 @@ Partial Public Class FRM_DrawPlanNew
             Project3D.BottomRightPointLatLong.Y = GMP.FromLocalToLatLng(GMP.Width, GMP.Height).Lat
 
             'draw wall alignment
-            Dim Pen1 As New Pen(Color.Red, 3)
-            DesignSection.DrawSectionsOnPlan(g, myG, Pen1, MyXo, MyYo, Project3D.DesignSections)
+            Using Pen1 As New Pen(Color.Red, 3)
+                DesignSection.DrawSectionsOnPlan(g, myG, Pen1, MyXo, MyYo, Project3D.DesignSections)
+            End Using
             DrawSiteMasterPlan.DrawOnGMAP(g, GMP, MySite, True, myG, MyViewFltrs)
 
             ' Each overlay has its own Try so that one failing overlay does not stop the later
