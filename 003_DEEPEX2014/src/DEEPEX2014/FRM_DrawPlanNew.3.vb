@@ -62,7 +62,7 @@ Partial Public Class FRM_DrawPlanNew
         Yclicked = myG.Ymax - (e.Y - MyYo) / SCLP
 
         If DeepCommandManager.IsActive("PushAddFooting") = True Then
-            Dim L As Integer
+            Dim L As Integer = -1
             Try
                 ' The backup is taken before the footing is appended, so undo returns to the list
                 ' without it.
@@ -78,7 +78,11 @@ Partial Public Class FRM_DrawPlanNew
                 Project3D.Footings(L).y = Yclicked
                 Project3D.update3DFEM(0)
             Catch ex As Exception
-
+                If L >= 0 AndAlso L < Project3D.Footings.Count Then
+                    Project3D.Footings.RemoveAt(L)
+                End If
+                MsgBox(ex.Message, vbExclamation, MyProgName & ": Add Footing")
+                GoTo 2003
             End Try
 
             ' ResetAllCommand sits inside this Try after the form is created, so if the form
@@ -112,7 +116,8 @@ Partial Public Class FRM_DrawPlanNew
                 End Select
 
             Catch ex As Exception
-
+                MsgBox(ex.Message, vbExclamation, MyProgName & ": Erase Item")
+                GoTo 2003
             End Try
 
         ElseIf DeepCommandManager.IsActive("PushAddUniformAreaLoad") = True Then
@@ -961,7 +966,8 @@ Partial Public Class FRM_DrawPlanNew
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message, vbExclamation, MyProgName)
+            GoTo 2003
         End Try
 
 2000:
