@@ -299,12 +299,16 @@ Partial Public Class FRM_DrawPlanNew
             Project3D.SubwayLines(selectedsubwayline).movepoint(selectedpoint, MyXcur, MyYcur)
 
             currentContext = BufferedGraphicsManager.Current
-            Dim buffer As BufferedGraphics = currentContext.Allocate(Me.CreateGraphics(), Me.DisplayRectangle)
+            Dim winGR As Graphics = Me.CreateGraphics()
+            Dim buffer As BufferedGraphics = currentContext.Allocate(winGR, Me.DisplayRectangle)
             Dim GR As Graphics = buffer.Graphics
             Dim u As Pen = New Pen(Color.Teal, 3)
             Project3D.SubwayLines(selectedsubwayline).Draw(GR, myG, u, -1, MyXo, MyYo)
+            u.Dispose()
+            buffer.Dispose()
+            winGR.Dispose()
         End If
-        ' Middle-button drag pans. X limits shift by the gap between the press position and the
+        ' Middle-button drag pans. View limits shift by the gap between the press position and the
         ' cursor: pressed at 100 and now at 95, Xmin and Xmax grow by 5, so the content follows
         ' the mouse.
         If e.Button = Windows.Forms.MouseButtons.Middle Then
@@ -321,6 +325,8 @@ Partial Public Class FRM_DrawPlanNew
             t15 = myG.Ymax
             t16 = Project3D.DesignSections(Me.nSectionCur).MyInfo.Bottom
             t18 = InitialY - MyYcur
+            myG.Ymin += t18
+            myG.Ymax += t18
 
             WhatCalledMe = "1: FormMain_New.vb . Me.MouseRollerDrag"
 
