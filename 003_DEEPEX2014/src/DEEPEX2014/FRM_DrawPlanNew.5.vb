@@ -377,11 +377,13 @@ Partial Public Class FRM_DrawPlanNew
                 ' Expects "SCALE ROADS <factor>" with single spaces, because the factor is read
                 ' from the third token.
                 Dim S1() As String = MTXT_Command.Text.ToString.Split(" "c)
-                Dim ff As Double = CDbl(S1(2))
-                ' Zero or negative factors are raised to 0.00001, so 0 and -2 both scale by
-                ' 0.00001.
-                ff = Math.Max(ff, 0.00001)
-                Project3D.CadMapperRoads.Scale(ff)
+                Dim ff As Double
+                If S1.Length > 2 AndAlso Double.TryParse(S1(2), ff) Then
+                    ' Zero or negative factors are raised to 0.00001, so 0 and -2 both scale by
+                    ' 0.00001.
+                    ff = Math.Max(ff, 0.00001)
+                    Project3D.CadMapperRoads.Scale(ff)
+                End If
             End If
             MTXT_Command.Text = ""
 
@@ -516,10 +518,11 @@ Partial Public Class FRM_DrawPlanNew
             ' Passing True keeps the image on the clipboard after the program exits, which is why
             ' the bitmap can be disposed right after.
             Clipboard.SetDataObject(tmpBit, True)
-            g.Dispose()
-            tmpBit.Dispose()
         Catch ex As Exception
             MsgBox(ex.ToString)
+        Finally
+            g.Dispose()
+            tmpBit.Dispose()
         End Try
     End Sub
     Private Sub TLR_Print_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TLR_Print.Click
