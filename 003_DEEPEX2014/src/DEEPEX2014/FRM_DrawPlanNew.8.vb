@@ -245,7 +245,8 @@ Partial Public Class FRM_DrawPlanNew
 
     ''' <summary>
     ''' Precedence is graph clicks, building footings, footings, then extruded structures. The first
-    ''' hit returns at once, skipping the project-plan detection and status bar update further down.
+    ''' hit returns at once, skipping the project-plan detection further down. Building, footing
+    ''' and structure hits write their own text to the status bar first.
     ''' </summary>
     Private Sub DetectMouseIsOver(ByRef nDESmodel As Integer, _
                                   ByRef SelectedItemChanged As Boolean, _
@@ -289,6 +290,7 @@ Partial Public Class FRM_DrawPlanNew
                             bDetected = P3.Buildings(I).DetectPlan_BuildingFootings(P3.DesignSections(nSectionCur).StageCur, Xcur, Ycur, nSect, ClickIs, MouseCur.X, MouseCur.Y)
                             If bDetected Then
                                 NSTR = "Bldg: " & P3.Buildings(I).Name & ", Footing: " & P3.Buildings(I).Foot(nSect, ClickIs).Name
+                                STB.Panels(3).Text = NSTR
                                 Exit Sub
                             End If
                         End If
@@ -307,6 +309,7 @@ Partial Public Class FRM_DrawPlanNew
                             bDetected = P3.Footings(I).DetectPlan(Xcur, Ycur, P3.DesignSections(nSectionCur).StageCur, MouseCur.X, MouseCur.Y)
                             If bDetected Then
                                 NSTR = "Footing :" & I & ", Name: " & P3.Footings(I).Name
+                                STB.Panels(3).Text = NSTR
                                 If DoubleClickB Then
                                     Dim ufooting As New FRM_Footing_OLD(0, I, P3.DesignSections(nSectionCur).MyInfo.UnitSystem, P3.DesignSections(nSectionCur).StageCur, False,
                                                                      -1, -1, -1, nSectionCur, True)
@@ -329,6 +332,7 @@ Partial Public Class FRM_DrawPlanNew
                             ES = P3.ExtrudedStructures(P3.ExtrudedStructuresVisible(I))
                             If ES.IsDetected(MouseCur.X, MouseCur.Y, bDetected) Then
                                 NSTR = "Structure :" & P3.ExtrudedStructuresVisible(I) & ": " & ES.Name
+                                STB.Panels(3).Text = NSTR
                                 Exit Sub
                             End If
                         Next
