@@ -315,6 +315,7 @@ Namespace DEEPEX2014
                         End If
                     Next
                 Next
+                MyPen.Dispose()
             End If
 
             If myG.ScaleX * ScalingFactor > 100 Then
@@ -342,6 +343,7 @@ Namespace DEEPEX2014
                                 End If
                             Next
                         Next
+                        MyPen.Dispose()
                     End If
                 End If
             End If
@@ -358,9 +360,11 @@ Namespace DEEPEX2014
                             End If
                         End If
                     Next
+                    MyPen.Dispose()
                 End If
             End If
 
+            myC.Dispose()
 
         End Sub
     End Class
