@@ -82,12 +82,12 @@ Public Class FRM_Drive_UserSlopesBelowGrade
         If DS.UseRightWall = False Then
             UpdateMyFRM(DS.Staging(0).S(MyN))
         Else
-            ' Only wall index 1 reads Staging(1). Every other index, including negative ones,
-            ' shows the first wall's values.
-            If (MyWallIndex <= 0) Or (MyWallIndex > 1) Then
+            ' A positive wall index reads that wall's staging. Zero and negative indexes
+            ' show the first wall's values.
+            If (MyWallIndex <= 0) Then
                 UpdateMyFRM(DS.Staging(0).S(MyN))
-            ElseIf MyWallIndex = 1 Then
-                UpdateMyFRM(DS.Staging(1).S(MyN))
+            Else
+                UpdateMyFRM(DS.Staging(MyWallIndex).S(MyN))
             End If
         End If
     End Sub
@@ -172,8 +172,8 @@ Public Class FRM_Drive_UserSlopesBelowGrade
             End If
             If MyWallindex > 0 Then
                 If DS.UseRightWall = True Then
-                    ' A positive index writes only that wall's staging, even though the form was
-                    ' filled from Staging(0) for indexes above 1.
+                    ' A positive index writes only that wall's staging, the same one the form was
+                    ' filled from.
                     GetForm(DS.Staging(MyWallindex).S)
                 End If
             End If
