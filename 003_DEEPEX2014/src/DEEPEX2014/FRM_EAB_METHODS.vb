@@ -127,8 +127,8 @@ Public Class FRM_EAB_METHODS
                 ST.Drive_AdaptiveApparent_PressureMethod = 0
             Case 1
                 ST.Drive_AdaptiveApparent_PressureMethod = 3
-                ' CDbl raises an exception on non-numeric text, and stages earlier in the range
-                ' keep their new values.
+                ' OK only closes the form with numeric text here, so CDbl converts it for every
+                ' stage in the range.
                 ST.Drive_KaKoRat = CDbl(Me.TXT_RatKaKo.Text)
 
         End Select
@@ -146,6 +146,10 @@ Public Class FRM_EAB_METHODS
     End Sub
 
     Private Sub BTNOk_Click(sender As System.Object, e As System.EventArgs) Handles BTNOk.Click
+        If Me.ComboBox1.SelectedIndex = 1 AndAlso Not IsNumeric(Me.TXT_RatKaKo.Text) Then
+            Me.TXT_RatKaKo.Focus()
+            Return
+        End If
         getVals = True
         Me.Hide()
     End Sub
