@@ -114,7 +114,7 @@ Public Class FRM_ElementConnector
         ' A different item type invalidates the old link, so the connected item is reset to "Not
         ' defined".
         If Not (C1 = L.Item(i).ConnectedItemType) Then
-            L.Item(i).ConnectionItemTag = 0
+            L.Item(i).ConnectionItemTag = ""
             CBX_Item.SelectedIndex = 0
         End If
         LST.Items(i) = L.Item(i).ReturnName(Project3D)
