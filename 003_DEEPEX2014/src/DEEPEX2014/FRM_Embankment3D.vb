@@ -207,11 +207,11 @@ Public Class FRM_Embankment3D
             Case 0
                 u.Items(ind).Items(i).Name = DGV.Item(e.ColumnIndex, e.RowIndex).Value
             Case 1
-                u.Items(ind).Items(i).N1.x = DGV.Item(e.ColumnIndex, e.RowIndex).Value
+                If IsNumeric(DGV.Item(e.ColumnIndex, e.RowIndex).Value) Then u.Items(ind).Items(i).N1.x = DGV.Item(e.ColumnIndex, e.RowIndex).Value Else DGV.Item(e.ColumnIndex, e.RowIndex).Value = u.Items(ind).Items(i).N1.x
             Case 2
-                u.Items(ind).Items(i).N1.y = DGV.Item(e.ColumnIndex, e.RowIndex).Value
+                If IsNumeric(DGV.Item(e.ColumnIndex, e.RowIndex).Value) Then u.Items(ind).Items(i).N1.y = DGV.Item(e.ColumnIndex, e.RowIndex).Value Else DGV.Item(e.ColumnIndex, e.RowIndex).Value = u.Items(ind).Items(i).N1.y
             Case 3
-                u.Items(ind).Items(i).N1.z = DGV.Item(e.ColumnIndex, e.RowIndex).Value
+                If IsNumeric(DGV.Item(e.ColumnIndex, e.RowIndex).Value) Then u.Items(ind).Items(i).N1.z = DGV.Item(e.ColumnIndex, e.RowIndex).Value Else DGV.Item(e.ColumnIndex, e.RowIndex).Value = u.Items(ind).Items(i).N1.z
         End Select
 
 
