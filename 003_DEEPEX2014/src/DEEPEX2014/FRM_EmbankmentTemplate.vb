@@ -74,8 +74,8 @@ Public Class FRM_EmbankmentTemplate
     End Sub
     Private Sub GetFRM(ByRef o As EmbankmentTemplate)
         o.NAME = TXT_Name.Text
-        ' An empty or non-numeric box makes CDbl throw. The exception leaves the constructor with
-        ' the fields above already assigned.
+        ' An empty or non-numeric box would make CDbl throw, so OK does not close the form until
+        ' every numeric box holds a number.
         o.TOP_EL = CDbl(TXT_EL.Text)
         o.SLOPE_LEFT_H = CDbl(TXT_SLOPE_L_H.Text)
         o.SLOPE_LEFT_V = CDbl(TXT_SLOPE_L_V.Text)
@@ -90,6 +90,7 @@ Public Class FRM_EmbankmentTemplate
         ' Stored 0-based as the combo index, unlike SOIL_INDEX.
         o.WallSectionIndex = CBX_WallSection.SelectedIndex
         o.UseStoneColumns = CHK_UseStoneColumns.Checked
+        o.STONEC_SPACING = CDbl(TXT_STC_SPACEH.Text)
         o.UseGeotextiles = CHK_UseGeotextiles.Checked
         o.IncludeAllSoilRstages = CHK_SOILR_ALL_STAGES.Checked
         o.SoilReinfSpacingV = CDbl(TXT_SOILR_SPACE.Text)
@@ -100,7 +101,18 @@ Public Class FRM_EmbankmentTemplate
         o.NoTracks = CInt(TXT_Tracks.Text)
     End Sub
 
+    Private Function AllNumeric() As Boolean
+        For Each t As TextBox In New TextBox() {TXT_EL, TXT_SLOPE_L_H, TXT_SLOPE_L_V, TXT_SLOPE_R_H, TXT_SLOPE_R_V, TXT_Width, TXT_Stickup, TXT_EmbedBelow, TXT_STC_SPACEH, TXT_SOILR_SPACE, TXT_QSUR, TXT_Tracks}
+            If Not IsNumeric(t.Text) Then Return False
+        Next
+        Return True
+    End Function
+
     Private Sub BTNOk_Click(sender As System.Object, e As System.EventArgs) Handles BTNOk.Click
+        If Not AllNumeric() Then
+            MessageBox.Show("Please enter a number in every numeric box.")
+            Return
+        End If
         Me.GetVals = True
         Me.Hide()
     End Sub
@@ -126,17 +138,18 @@ Public Class FRM_EmbankmentTemplate
     Private Sub BTN_EDIT_WALL_Click(sender As System.Object, e As System.EventArgs) Handles BTN_EDIT_WALL.Click
         Dim DoOpen As Boolean
         Dim ind As Integer = CBX_WallSection.SelectedIndex
+        Dim oldUb As Integer = Project3D.WallSections.GetUpperBound(0)
         Dim F As New FRM_Wall(False, CBX_WallSection.SelectedIndex, DoOpen, True)
         If DoOpen Then
             UpdateWallList(CBX_WallSection, Project3D.WallSections)
             Dim Ii As Integer = Project3D.WallSections.GetUpperBound(0)
-            ' A bound past the old selection is taken as a newly added section and selected. For
-            ' example, with ind 2 and bound 3, index 3 is chosen. Otherwise the selection falls
-            ' back to 0.
-            If Ii > ind Then
+            ' A bound past the old bound is taken as a newly added section and selected. For
+            ' example, with old bound 2 and bound 3, index 3 is chosen. Otherwise the previous
+            ' selection is kept.
+            If Ii > oldUb Then
                 CBX_WallSection.SelectedIndex = Ii
             Else
-                CBX_WallSection.SelectedIndex = 0
+                CBX_WallSection.SelectedIndex = Math.Min(ind, Ii)
             End If
         End If
     End Sub
