@@ -24,8 +24,10 @@ Public Class FRM_EstimateSubgradeModulus
         ' Blocks until the dialog is hidden, so the caller gets mVal as soon as New returns.
         Me.ShowDialog()
 
-        If GetVals = True Then
+        If GetVals = True AndAlso IsNumeric(TXT_m.Text) Then
             mVal = CDbl(TXT_m.Text)
+        Else
+            GetVals = False
         End If
     End Sub
     Public GetVals As Boolean
@@ -46,10 +48,10 @@ L0:
         If MyI.UnitSystem <> 2 Then 'convert inputs back to SI
             Dim myc As ModMain.UnitConversion = DetermineUnitConvertor(UnitConvert(MyI.UnitSystem - 1), UnitConvert(1))
             c *= myc.c
-            vb1 *= myc.Dx
+            vb *= myc.Dx
         End If
-        vb1 *= 0.01 '#cm to m
-        ' Example: FR1 = 30, c = 0, vb = 1 gives (0.2·900 − 30 + 0)/1 = 150.
+        vb *= 0.01 '#cm to m
+        ' Example: FR1 = 30, c = 0, vb = 1 cm gives (0.2·900 − 30 + 0)/0.01 = 15000.
         Est_subgrade_kur = (0.2 * FR1 ^ 2 - FR1 + c) / vb
 
         If MyI.UnitSystem <> 2 Then 'convert outputs back to Current units
