@@ -156,6 +156,11 @@ Public Class FRM_ExtrudedStructure
         e.DamageAnalysisMode = CBX_DamageMode.SelectedIndex
         e.DSindex = CBX_DSindex.SelectedIndex
         e.eCrit = CType(TXT_eCrit.Text, Double)
+        If CBX_BuildingClassProfile.SelectedIndex >= 0 Then
+            e.CategoryScore.UseProfile = CBX_BuildingClassProfile.SelectedIndex - 1
+        End If
+        e.CategoryScore.OverallScore = CDbl(TXT_OverallScore.Text)
+        e.CategoryScore.InitialDamageScore = CDbl(TXT_InitialScore.Text)
         If ExtWallMatCritIndex <> e.ExtWallCritMatIndex Then
             'update all
             For Each W As ExtrudedWall In e.Walls
@@ -188,6 +193,17 @@ Public Class FRM_ExtrudedStructure
     ''' Hide ends ShowDialog in the constructor while the controls stay readable for GetFRM.
     ''' </summary>
     Private Sub BTNOk_Click(sender As Object, e As EventArgs) Handles BTNOk.Click
+        Dim d As Double
+        If CHK_MOVE_BASE_EL.Checked = True AndAlso Not Double.TryParse(TXT_BaseEL.Text, d) Then
+            TXT_BaseEL.Focus()
+            Return
+        End If
+        For Each T As Control In New Control() {TXT_Hfloor, TXT_BasementH, TXT_qDL, TXT_qLL, TXT_Twall, TXT_gWall, TXT_Tslab, TXT_qFOOT, TXT_qSLAB, TXT_eCrit, TXT_OverallScore, TXT_InitialScore}
+            If Not Double.TryParse(T.Text, d) Then
+                T.Focus()
+                Return
+            End If
+        Next
         GetVals = True
         Me.Hide()
     End Sub
@@ -280,7 +296,7 @@ Public Class FRM_ExtrudedStructure
     Private Sub BTN_EditBuildingClass_Click(sender As Object, e As EventArgs) Handles BTN_EditBuildingClass.Click
         ' Nothing happens for "Not selected". The typed scores are stored before the editor opens
         ' so it starts from them.
-        If CBX_BuildingClassProfile.SelectedIndex = 0 Then Return
+        If CBX_BuildingClassProfile.SelectedIndex <= 0 Then Return
         ext.CategoryScore.UseProfile = CBX_BuildingClassProfile.SelectedIndex - 1
         Dim Score As Double
         If Double.TryParse(TXT_OverallScore.Text, Score) Then ext.CategoryScore.OverallScore = Score
