@@ -166,8 +166,8 @@ Partial Class FRM_FEM3D_StageProperties
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.Color.FromArgb(CType(CType(213, Byte), Integer), CType(CType(228, Byte), Integer), CType(CType(243, Byte), Integer))
         Me.ClientSize = New System.Drawing.Size(858, 450)
-        Me.Controls.Add(Me.Panel1)
         Me.Controls.Add(Me.DGV)
+        Me.Controls.Add(Me.Panel1)
         Me.MinimizeBox = False
         Me.Name = "FRM_FEM3D_StageProperties"
         Me.ShowIcon = False
