@@ -65,8 +65,8 @@ Public Class FRM_FEM3D_StageProperties
         o.Name = D.Item(0, i).Value
         o.AnalysisType = COL_ANALYSIS_TYPE.Items.IndexOf(D.Item(1, i).Value)
         o.UseArcLengthControl = D.Item(2, i).Value
-        o.FE_InitialSubStepIncrement = D.Item(3, i).Value
-        o.FE_SubStepRelativeTolerance = D.Item(4, i).Value
+        If IsNumeric(D.Item(3, i).Value) Then o.FE_InitialSubStepIncrement = D.Item(3, i).Value
+        If IsNumeric(D.Item(4, i).Value) Then o.FE_SubStepRelativeTolerance = D.Item(4, i).Value
         o.Algorithm = COL_ALGORITHM.Items.IndexOf(D.Item(5, i).Value)
         o.combineAlgos = D.Item(6, i).Value
         o.substepMethod = COL_SUBSTEPMETHOD.Items.IndexOf(D.Item(7, i).Value)
