@@ -33,6 +33,11 @@ Public Class FRM_FEM3D_WallConnection
     End Sub
 
     Private Sub BTNOk_Click(sender As System.Object, e As System.EventArgs) Handles BTNOk.Click
+        If Not (IsNumeric(Me.TXT_Kx.Text) AndAlso IsNumeric(Me.TXT_Ky.Text) AndAlso IsNumeric(Me.TXT_Kz.Text) AndAlso
+                IsNumeric(Me.TXT_KxR.Text) AndAlso IsNumeric(Me.TXT_KyR.Text) AndAlso IsNumeric(Me.TXT_KzR.Text)) Then
+            MsgBox("Please enter a numeric value for every stiffness.", MsgBoxStyle.Exclamation)
+            Return
+        End If
         GetVals = True
         Me.Hide()
     End Sub
