@@ -123,9 +123,9 @@ Friend Class FRM_FEslabVisualizer
 
                 Values(i) = slab.getRzGslabValue(X, Y, Z)
             End If
-            ' L is the sum of the X, Y and Z offsets from the start point, not the straight-line
-            ' distance; a move of 3 in X and 4 in Y gives L = 7.
-            L(i) = Z - z1 + (X - x1) + (Y - y1)
+            ' L is the straight-line distance from the start point; a move of 3 in X and 4 in Y
+            ' gives L = 5.
+            L(i) = Math.Sqrt((X - x1) ^ 2 + (Y - y1) ^ 2 + (Z - z1) ^ 2)
         Next
         Me.CorrelationValuePicker1.clearCurves()
         ' The values go on the horizontal axis and L goes on the vertical axis.
