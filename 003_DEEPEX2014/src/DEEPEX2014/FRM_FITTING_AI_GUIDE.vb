@@ -107,7 +107,7 @@ Public Class FRM_FITTING_AI_GUIDE
         Dim col = e.ColumnIndex
 
         ' Column -1 is the row header, which has no wall.
-        If col < 0 Then
+        If col < 0 OrElse row < 0 Then
             Exit Sub
         End If
 
