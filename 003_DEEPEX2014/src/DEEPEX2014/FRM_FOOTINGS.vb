@@ -38,6 +38,7 @@ Partial Class FRM_Footing
         F.Dx = CDbl((Me.TXT_DX.Text))
         F.Dyw = CDbl((Me.TXT_Dyw.Text))
         F.Dy = CDbl((Me.TXT_DY.Text))
+        Dim oldShape = F.Shape
         F.Shape = 0
         F.T = CDbl((Me.TXT_T.Text))
         F.x = CDbl(Me.TXT_X.Text)
@@ -70,7 +71,7 @@ Partial Class FRM_Footing
         ' F.THETA still holds the value F came in with here, because the new angle is read further
         ' down.
         If F.THETA <> tempFT.THETA Then isPilePositionChanged = True
-        If F.Shape <> tempFT.Shape Then
+        If oldShape <> tempFT.Shape Then
             isGeoChanged = True
             isPilePositionChanged = True
         Else
@@ -362,9 +363,13 @@ Partial Class FRM_Footing
 
             Else
 
-                ' A malformed row ends the paste here, before the old piles are removed, so rows
-                ' already added stay next to them.
+                ' A malformed row ends the paste here, before the old piles are removed; rows
+                ' already added are taken out again, so the old piles stay as they were.
                 MsgBox("wrong dimensions of copied table. Only paste Nx3 dimension tables with [name x y] or Nx5 dimension tables with [name x y Length SectionId]!", MsgBoxStyle.Exclamation)
+                For deleteRowCount = tempFT.Piles.Count - 1 To ucnt + 1 Step -1
+                    Me.DGV_PILES.Rows.RemoveAt(deleteRowCount)
+                    tempFT.Piles.RemoveAt(deleteRowCount)
+                Next
                 Exit Sub
 
             End If
@@ -457,10 +462,10 @@ Partial Class FRM_Footing
                 Dim k As Integer
                 For k = 0 To nof
 
-                    ' Cells 3 to 7 fill FX, FY, FZ, Mxx and Myy in that order.
-                    tempFT.MyLoads.Last.MyLoads(0).VAL(k).FX = CDbl(cell_del(3))
-                    tempFT.MyLoads.Last.MyLoads(0).VAL(k).FY = CDbl(cell_del(4))
-                    tempFT.MyLoads.Last.MyLoads(0).VAL(k).FZ = CDbl(cell_del(5))
+                    ' Cells 3 to 7 fill FZ, FX, FY, Mxx and Myy in that order.
+                    tempFT.MyLoads.Last.MyLoads(0).VAL(k).FZ = CDbl(cell_del(3))
+                    tempFT.MyLoads.Last.MyLoads(0).VAL(k).FX = CDbl(cell_del(4))
+                    tempFT.MyLoads.Last.MyLoads(0).VAL(k).FY = CDbl(cell_del(5))
                     tempFT.MyLoads.Last.MyLoads(0).VAL(k).Mxx = CDbl(cell_del(6))
                     tempFT.MyLoads.Last.MyLoads(0).VAL(k).Myy = CDbl(cell_del(7))
 
@@ -475,6 +480,10 @@ Partial Class FRM_Footing
             Else
 
                 MsgBox("wrong dimensions of copied table. Only paste Nx8 dimension tables with [Name    x" & vbTab & "y" & vbTab & "Fz" & vbTab & "Fx" & vbTab & "Fy" & vbTab & "Mx" & vbTab & "My]!", MsgBoxStyle.Exclamation)
+                For deleteRowCount = tempFT.MyLoads.Count - 1 To ucnt + 1 Step -1
+                    Me.DGV_LoadGroups.Rows.RemoveAt(deleteRowCount)
+                    tempFT.MyLoads.RemoveAt(deleteRowCount)
+                Next
                 Exit Sub
 
             End If
