@@ -89,7 +89,7 @@ Public Class FRM_FloodAnalysisSettings
         Me.LAB_L3.Text = MyI.UnitL
         Me.LAB_L4.Text = MyI.UnitL
         Me.LAB_L5.Text = MyI.UnitL
-        Me.LAB_FL1.Text = MyI.UnitF & "/" & MyI.UnitF
+        Me.LAB_FL1.Text = MyI.UnitF & "/" & MyI.UnitL
         Me.LAB_V1.Text = MyI.UnitL & "/sec"
         Me.LAB_L8.Text = MyI.UnitL
     End Sub
@@ -158,7 +158,7 @@ Public Class FRM_FloodAnalysisSettings
     Private Sub CBX_WaterVelocityDistribution_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CBX_WaterVelocityDistribution.SelectedIndexChanged
 
         If Me.CBX_WaterVelocityDistribution.SelectedIndex = 2 Then
-            PAN_VPERCENT_BASE.Visible = False
+            PAN_VPERCENT_BASE.Visible = True
         Else
             PAN_VPERCENT_BASE.Visible = False
         End If
