@@ -12,10 +12,10 @@ Partial Friend Class FRM_Footing
         Tst = IsNumeric(Str)
         If Tst = False Then Throw New Exception("Enter a numeric value")
         If Tst Then
-            ' CLng rounds, so text from -0.5 up to 0 passes as 0. Numeric text beyond the Long
+            ' CLng rounds, so the sign is checked on the unrounded value. Numeric text beyond the Long
             ' range throws, and the caller shows that message.
             x = CLng(sender.Text)
-            If x < 0 Then Throw New Exception("Enter a positive value")
+            If CDbl(Str) < 0 Then Throw New Exception("Enter a positive value")
         End If
 
     End Sub
@@ -116,9 +116,9 @@ Partial Friend Class FRM_Footing
             sender.text = MyPR
             Dim MesStr As String
             Dim MyPR2 As Integer = CInt(TXT_Pr2.Text)
-            ' The upper stage bound is the larger of the Pr2 box and nStages. Example: Pr2 = 3 and
-            ' nStages = 5 accept stages 0 to 5.
-            MyPR2 = Math.Max(MyPR2, nStages)
+            ' The upper stage bound is the smaller of the Pr2 box and nStages. Example: Pr2 = 3 and
+            ' nStages = 5 accept stages 0 to 3.
+            MyPR2 = Math.Min(MyPR2, nStages)
             Dim MyPR1 As Integer
             MyPR1 = 0
 
