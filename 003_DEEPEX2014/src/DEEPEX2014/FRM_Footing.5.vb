@@ -109,8 +109,8 @@ Partial Class FRM_Footing
 
                 Dim d As Integer
                 d = DGV_R.Item(e.ColumnIndex, e.RowIndex).Value
-                ' Only the value 1 marks a pile strip; every other value clears it.
-                If d = 1 Then
+                ' Only the value 1 or -1 (Boolean True) marks a pile strip; every other value clears it.
+                If d = 1 OrElse d = -1 Then
                     T.IsPileStrip = True
                 Else
                     T.IsPileStrip = False
