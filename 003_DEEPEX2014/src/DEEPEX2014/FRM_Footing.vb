@@ -120,7 +120,7 @@ Partial Class FRM_Footing
                         ResetCalculatedDesignSection(Project3D.DesignSections(nSectionCur), False)
                     Else
                         ' Answering No leaves the footing and the stored results as they were.
-                        Exit Sub
+                        Exit Try
                     End If
                 End If
                 GetMyForm(Project3D.Footings.Item(nF), MyN)
@@ -142,6 +142,7 @@ Partial Class FRM_Footing
                     Else
                         Project3D.Footings.RemoveAt(Project3D.Footings.Count - 1)
                     End If
+                    NewFoot = False
                 End If
             End If
         Catch ex As Exception
@@ -201,7 +202,7 @@ Partial Class FRM_Footing
                         IsCalculated = False
                         ResetCalculatedDesignSection(Project3D.DesignSections(nSectionCur), False)
                     Else
-                        Exit Sub
+                        Exit Try
                     End If
                 End If
                 ' Values are written straight into the referenced footing.
