@@ -21,6 +21,7 @@ Public Class FRM_Footing_OLD
     Dim GetVals As Boolean = False
     Dim nSectionCur As Integer
     Dim nStages As Integer
+    Dim nPileRowDeleting As Integer
 
     Public Sub New(ByRef xDoc As Xml.XmlDocument, ByRef node As Xml.XmlElement)
 
@@ -153,9 +154,9 @@ Public Class FRM_Footing_OLD
             sender.Text = newST
 
             Smax = CInt(TXT_Pr2.Text)
-            ' The upper bound is the larger of the "to" stage and the stage count. "From" is never
-            ' rejected just because it exceeds the current "to" value.
-            Smax = Math.Max(Smax, nStages)
+            ' The upper bound is the smaller of the "to" stage and the stage count, so "From" cannot
+            ' exceed the current "to" value.
+            Smax = Math.Min(Smax, nStages)
             Smin = 0
             If newST < Smin Or newST > Smax Then
                 msg = "Enter a stage between " & Smin & " and " & Smax
@@ -642,20 +643,25 @@ Public Class FRM_Footing_OLD
 
     End Sub
 
+    Private Sub RecordPileRowDeleting(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DGV_PILES.UserDeletingRow
+        nPileRowDeleting = e.Row.Index
+    End Sub
+
     Private Sub DVG_Piles_UserDeletedRow(sender As Object, e As DataGridViewRowEventArgs) Handles DGV_PILES.UserDeletedRow
 
     End Sub
 
     ''' <summary>
-    ''' The grid row index addresses the pile to remove. If there is no current row, the first pile
-    ''' is removed and the lateral-load and fixity options are hidden.
+    ''' The grid row index addresses the pile to remove. If there is no current row, the
+    ''' lateral-load and fixity options are hidden.
     ''' </summary>
     Private Sub DVG_Piles_UserDeletingRow(sender As Object, e As DataGridViewRowEventArgs) Handles DGV_PILES.UserDeletedRow
         Dim I As Integer
         Try
             I = DGV_PILES.CurrentRow.Index
+            I = nPileRowDeleting
         Catch ex As Exception
-            I = 0
+            I = nPileRowDeleting
             PAN_LAT_FORCE.Visible = False
             CHK_PilesAreFixed.Visible = False
 
