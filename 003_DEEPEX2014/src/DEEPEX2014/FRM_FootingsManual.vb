@@ -250,6 +250,7 @@ Public Class FRM_FootingsManual
                             If Project3D.Footings(nRow).IsSurface Then
                                 n = Y_Surface(nSelectedStage, Project3D.Footings(nRow).x, .DesignSections(nSectionCur).Stages(nSelectedStage), _
                                         .DesignSections(nSectionCur).Staging(0).MyWall, Project3D, False)
+                                DGR.Item(nCol, nRow).Value = n
                             End If
                             Project3D.Footings(nRow).z(nSelectedStage) = n
                         Catch ex As Exception
@@ -301,7 +302,7 @@ Public Class FRM_FootingsManual
                             n = DGR.Item(nCol, nRow).Value
                             Project3D.Footings(nRow).TreatAsPointLoad(nSelectedStage) = n
                         Catch ex As Exception
-                            DGR.Item(nCol, nRow).Value = Project3D.Footings(nRow).TreatAsPointLoad
+                            DGR.Item(nCol, nRow).Value = Project3D.Footings(nRow).TreatAsPointLoad(nSelectedStage)
                         End Try
                         'Average over support spacing
                     Case 12
@@ -364,12 +365,12 @@ Public Class FRM_FootingsManual
     End Sub
 
     ''' <summary>
-    ''' Removes the footing at the current row from the model. The grid then deletes its own row,
+    ''' Removes the footing at the deleted row from the model. The grid then deletes its own row,
     ''' since the deletion is not cancelled.
     ''' </summary>
     Private Sub DGR_UserDeletingRow(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowCancelEventArgs) Handles DGR.UserDeletingRow
         Try
-            Dim nRow As Integer = DGR.CurrentCell.RowIndex
+            Dim nRow As Integer = e.Row.Index
             Dim UB As Integer = DGR.Rows.Count - 1
 
             EraseFooting(Project3D.Footings, nRow)
@@ -469,6 +470,7 @@ Public Class FRM_FootingsManual
             nCurStage = LST_ST.SelectedIndex
             If nCurStage < 0 Then Exit Sub
 
+            If DGR.CurrentCell Is Nothing Then Exit Sub
             nCurFooting = DGR.CurrentCell.RowIndex
             If nCurFooting < 0 Then Exit Sub
             Dim nCurColumn As Integer = 3
@@ -487,6 +489,7 @@ Public Class FRM_FootingsManual
     ''' </summary>
     Private Sub BTN_SameOpt_Click(sender As Object, e As EventArgs) Handles BTN_SameOpt.Click
         Dim i, nCurFooting, nCurStage As Integer
+        If DGR.CurrentCell Is Nothing Then Exit Sub
         nCurFooting = DGR.CurrentCell.RowIndex
         nCurStage = LST_ST.SelectedIndex
         Dim b, V, W As Double
