@@ -150,7 +150,8 @@ Public Class FRM_GeoTechTestTableView
                 mybool = Date.TryParse(oval, MyDate)
                 If mybool Then MyGT.DateCompleted = MyDate Else MsgBox("Date format not acceptable")
             Case 4
-                MyGT.Position.Depth = oval
+                Dim MyDepth As Double
+                If Double.TryParse(oval, MyDepth) Then MyGT.Position.Depth = MyDepth Else MsgBox("Depth format not acceptable")
             Case 5
                 ' The placeholder maps to -1; a name matching no item leaves BoringIndex
                 ' unchanged.
