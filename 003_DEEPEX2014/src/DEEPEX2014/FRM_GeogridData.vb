@@ -79,7 +79,8 @@ Public Class FRM_GeogridData
     Private Sub BTNOk_Click(sender As Object, e As EventArgs) Handles BTNOk.Click
         ' Grid indices follow the Columns.AddRange order in the designer, not the numbers in the
         ' ColumnN names.
-        Dim ir As Integer = DGV.CurrentRow.Index
+        Dim ir As Integer = -1
+        If DGV.CurrentRow IsNot Nothing Then ir = DGV.CurrentRow.Index
         If ir >= 0 Then
             PassValues = True
             MyName = DGV.Item(0, ir).Value
@@ -88,9 +89,9 @@ Public Class FRM_GeogridData
             ULS10 = DGV.Item(2, ir).Value
             ULS20 = DGV.Item(3, ir).Value
             Jstr = DGV.Item(4, ir).Value
-            Rweight = DGV.Item(5, ir).Value
-            LL = DGV.Item(6, ir).Value
-            LW = DGV.Item(7, ir).Value
+            LL = DGV.Item(5, ir).Value
+            LW = DGV.Item(6, ir).Value
+            Rweight = DGV.Item(7, ir).Value
             AL = DGV.Item(8, ir).Value
             AT = DGV.Item(9, ir).Value
             WLR = DGV.Item(10, ir).Value
