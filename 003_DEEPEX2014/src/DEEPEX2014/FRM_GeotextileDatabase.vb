@@ -277,8 +277,9 @@ Public Class FRM_GeotextileDatabase
                 MyStr(8) = GetTextToCharNew(AA, NameN, vbCr)
 
                 ' Only unit system 1 converts the stored values: lengths, unit weight and the
-                ' three per-length forces. Polymer and strain are shown as stored.
-                If Project3D.GeneralInfo.UnitSystem = 1 Then
+                ' three per-length forces. Polymer and strain are shown as stored. A line with an
+                ' empty name is skipped below, so it is not converted.
+                If Project3D.GeneralInfo.UnitSystem = 1 AndAlso MyStr(0) <> "" Then
 
                     ' convert all units to match project selection
                     Dim VV As Double
@@ -327,9 +328,17 @@ Public Class FRM_GeotextileDatabase
 
         Catch ex As Exception
 
+            ' A file that cannot be read leaves no rows or header text behind.
+            DGV.Rows.Clear()
+            TXT_MAN.Text = ""
+            TXT_WEB.Text = ""
+            TXT_TEL.Text = ""
+            TXT_COUNTRY.Text = ""
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
+
         End Try
 
-        ' This runs even after a parse error, so rows already added stay in the grid.
+        ' This runs even after a parse error.
         FileClose(N1)
 
     End Sub
