@@ -233,15 +233,15 @@ Public Class FRM_Geotextiles
             If ans <> 6 Then
                 Exit Sub
             End If
-            ' my_n = 0 means the last remaining entry is being removed.
-            If my_n = 0 Then
-                Enable_form(False)
-            End If
             ' With no selection, RemoveAt(-1) throws here, before any list changes, so the three
             ' lists stay aligned.
             MySS1.RemoveAt(I_select)
             MyInit.RemoveAt(I_select)
             LST_Geosynthetics.Items.RemoveAt(I_select)
+            ' my_n = 0 means the last remaining entry is being removed.
+            If my_n = 0 Then
+                Enable_form(False)
+            End If
             ' Selects the new last entry; after removing the only entry this is -1, which clears
             ' the selection.
             LST_Geosynthetics.SelectedIndex = my_n - 1
@@ -277,7 +277,7 @@ Public Class FRM_Geotextiles
             ' With nothing selected, the last entry is used as the replacement target.
             If i_Object < 0 Then i_Object = MySS1.Count - 1
             ans = MsgBox(MyMsg, MsgBoxStyle.YesNo, "Warning: Replace section?")
-            If ans = MsgBoxResult.Yes Then
+            If ans = MsgBoxResult.Yes AndAlso i_Object >= 0 Then
                 ' Replacing keeps the MyInit entry, so the entry keeps its original project index.
                 FRM.PassToGeotextile(MySS1(i_Object))
                 LST_Geosynthetics.Items(i_Object) = MySS1(i_Object).Name
@@ -287,6 +287,7 @@ Public Class FRM_Geotextiles
                 FRM.PassToGeotextile(MySS1(i_Object))
                 MyInit.Add(-1)
                 LST_Geosynthetics.Items.Add(MySS1(i_Object).Name)
+                Enable_form(True)
             End If
             LST_Geosynthetics.SelectedIndex = i_Object
         End If
@@ -337,6 +338,7 @@ Public Class FRM_Geotextiles
         ErrorProvider1.SetError(CType(sender, Control), "")
         str1 = sender.text
         i_Object = LST_Geosynthetics.SelectedIndex
+        If i_Object < 0 Then Exit Sub
         With MySS1(i_Object)
             .J = sender.Text
         End With
@@ -347,9 +349,20 @@ Public Class FRM_Geotextiles
         ErrorProvider1.SetError(CType(sender, Control), "")
         str1 = sender.text
         i_Object = LST_Geosynthetics.SelectedIndex
+        If i_Object < 0 Then Exit Sub
         With MySS1(i_Object)
             .J = sender.Text
         End With
+    End Sub
+    Private Sub TXT_j_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles TXT_J.Validating
+        Dim ErrorMessage1 As String
+        Try
+            ValidateNumber(sender)
+        Catch ex As Exception
+            e.Cancel = True
+            ErrorMessage1 = ex.Message
+            ErrorProvider1.SetError(CType(sender, Control), ErrorMessage1)
+        End Try
     End Sub
     Private Sub TXT_name_Validated(sender As Object, e As EventArgs) Handles TXT_Name.Validated
         Dim str1, str2 As String
@@ -413,6 +426,7 @@ Public Class FRM_Geotextiles
         ErrorProvider1.SetError(CType(sender, Control), "")
         str1 = sender.text
         i_Object = LST_Geosynthetics.SelectedIndex
+        If i_Object < 0 Then Exit Sub
         With MySS1(i_Object)
             .LL = sender.Text
         End With
@@ -434,6 +448,7 @@ Public Class FRM_Geotextiles
         ErrorProvider1.SetError(CType(sender, Control), "")
         str1 = sender.text
         i_Object = LST_Geosynthetics.SelectedIndex
+        If i_Object < 0 Then Exit Sub
         With MySS1(i_Object)
             .LW = sender.Text
         End With
@@ -455,6 +470,7 @@ Public Class FRM_Geotextiles
         ErrorProvider1.SetError(CType(sender, Control), "")
         str1 = sender.text
         i_Object = LST_Geosynthetics.SelectedIndex
+        If i_Object < 0 Then Exit Sub
         With MySS1(i_Object)
             .Uweight = sender.Text
         End With
@@ -476,6 +492,7 @@ Public Class FRM_Geotextiles
         ErrorProvider1.SetError(CType(sender, Control), "")
         str1 = sender.text
         i_Object = LST_Geosynthetics.SelectedIndex
+        If i_Object < 0 Then Exit Sub
         With MySS1(i_Object)
             .Strain = sender.Text
         End With
@@ -529,6 +546,7 @@ Public Class FRM_Geotextiles
         ErrorProvider1.SetError(CType(sender, Control), "")
         str1 = sender.text
         i_Object = LST_Geosynthetics.SelectedIndex
+        If i_Object < 0 Then Exit Sub
         With MySS1(i_Object)
             .Creep = sender.Text
         End With
@@ -549,6 +567,7 @@ Public Class FRM_Geotextiles
         ErrorProvider1.SetError(CType(sender, Control), "")
         str1 = sender.text
         i_Object = LST_Geosynthetics.SelectedIndex
+        If i_Object < 0 Then Exit Sub
         With MySS1(i_Object)
             .LTS = sender.Text
         End With
@@ -570,6 +589,7 @@ Public Class FRM_Geotextiles
         ErrorProvider1.SetError(CType(sender, Control), "")
         str1 = sender.text
         i_Object = LST_Geosynthetics.SelectedIndex
+        If i_Object < 0 Then Exit Sub
         With MySS1(i_Object)
             .TTS = sender.Text
         End With
