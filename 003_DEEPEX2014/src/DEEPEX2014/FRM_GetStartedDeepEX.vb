@@ -116,10 +116,9 @@ Public Class FRM_GetStartedDeepEX
 
     Private Sub BTN_PROMPT_GENERATE_Click(sender As Object, e As EventArgs) Handles BTN_GenModelPrompt.Click
 
-        ' Label3 is not part of the prompt. With the US default and tiebacks this gives "Create a
-        ' 30 foot with tiebacks", with two spaces because Label2 ends in a space. TXT_H is passed
+        ' Label3 follows the unit. Label2 ends in a space, so two spaces follow it. TXT_H is passed
         ' as typed, without a check.
-        Dim PromptCombined As String = Me.Label2.Text & " " & Me.TXT_H.Text & " " & Me.LAB_L1.Text & " "
+        Dim PromptCombined As String = Me.Label2.Text & " " & Me.TXT_H.Text & " " & Me.LAB_L1.Text & " " & Me.Label3.Text & " "
         ' The four options share Panel4, so only one suffix is appended.
         If RB_PROMPT_TIEBACKS.Checked Then PromptCombined = PromptCombined & Me.RB_PROMPT_TIEBACKS.Text
         If RB_PROMPT_SLABS.Checked Then PromptCombined = PromptCombined & Me.RB_PROMPT_SLABS.Text
