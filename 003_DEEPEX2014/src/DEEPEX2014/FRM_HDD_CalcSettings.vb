@@ -182,7 +182,21 @@ Public Class FRM_HDD_CalcSettings
 
     End Sub
 
+    Private Function FieldsAreNumeric() As Boolean
+        For Each t As System.Windows.Forms.Control In New System.Windows.Forms.Control() {TXT_RPclays, TXT_RPIGM, TXT_RPsands, TXT_RPsilts, TXT_RPuser, TXT_CalcStep, TXT_FS, TXT_FluidDensityFactor, TXT_FR_percent, TXT_adhPercent, TXT_FluidDragResistance, TXT_FluidKineticPressure, TXT_PercentFilled, TXT_FluidViscosity, TXT_ty, TXT_Qflow, TXT_DesignLife, TXT_TemperatureInstall, TXT_TemperatureOper, TXT_HDPE_PcFS_Install, TXT_HDPE_PcFS_Oper, TXT_HDPE_PHI_INSTALL, TXT_HDPE_PHI_Oper, TXT_HPDE_InstallTime}
+            If Not IsNumeric(t.Text) Then
+                t.Focus()
+                Return False
+            End If
+        Next
+        Return True
+    End Function
+
     Private Sub BTNOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTNOk.Click
+        If Not FieldsAreNumeric() Then
+            System.Windows.Forms.MessageBox.Show(Me, "Please enter a numeric value in every field.")
+            Return
+        End If
         Me.GetVals = True
         Me.Hide()
     End Sub
