@@ -34,7 +34,7 @@ Public Class FRM_HDD_ProfileWizard
         Me.ShowDialog()
         If (Me.GetValues = True) Then
 
-            ' Each Text converts implicitly to Double, so non-numeric input throws here.
+            ' Each Text converts implicitly to Double; OK only closes the dialog when every Text is numeric.
             ELcenter = Me.TXT_ELhor.Text
             Rentry = Me.TXT_Rentry.Text
             Rexit = Me.TXT_Rexit.Text
@@ -58,6 +58,11 @@ Public Class FRM_HDD_ProfileWizard
 
     Private Sub BTNOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTNOk.Click
         ' Hide ends ShowDialog; GetValues records that OK closed it.
+        If Not (IsNumeric(Me.TXT_ELhor.Text) AndAlso IsNumeric(Me.TXT_Rentry.Text) AndAlso IsNumeric(Me.TXT_Rexit.Text) _
+            AndAlso IsNumeric(Me.TXT_Lexit.Text) AndAlso IsNumeric(Me.TXT_Lentry.Text) _
+            AndAlso IsNumeric(Me.TXT_EntryAngle.Text) AndAlso IsNumeric(Me.TXT_ExitAngle.Text)) Then
+            Return
+        End If
         Me.GetValues = True
         Me.Hide()
     End Sub
