@@ -87,7 +87,8 @@ Public Class FRM_HDPE_Materials
         O.NAME = "MAT" & L.Count + 1
         L.Add(O)
         LST.Items.Add(O.NAME)
-        GRB.Enabled = True
+        LST.Enabled = True
+        GRB.Enabled = I >= 0
 
     End Sub
     Private Sub BTNDelete_Click(sender As Object, e As EventArgs) Handles BTNDelete.Click
@@ -227,7 +228,7 @@ Public Class FRM_HDPE_Materials
 
 
             ' This conversion only checks that the text is numeric. If it throws, the point keeps
-            ' its old value while the grid shows the new text.
+            ' its old value and the cell shows the error.
             Dim tes As Double = Str
 
             Select Case J
@@ -244,8 +245,9 @@ Public Class FRM_HDPE_Materials
                     L(I).PT(k).E = Str
 
             End Select
+            DGV_FY.Item(J, k).ErrorText = String.Empty
         Catch ex As Exception
-
+            If Not DGV_FY.Rows(e.RowIndex).IsNewRow Then DGV_FY.Item(e.ColumnIndex, e.RowIndex).ErrorText = ex.Message
         End Try
     End Sub
 
@@ -255,7 +257,7 @@ Public Class FRM_HDPE_Materials
             ' Rows.Count includes the empty new-row line. A count of 2 means one data row is left,
             ' and deleting that row is refused.
             Dim Cnt As Integer = sender.Rows.Count - 1
-            If Cnt <= 0 Then
+            If Cnt <= 1 Then
                 e.Cancel = True
             Else
 
@@ -301,7 +303,7 @@ Public Class FRM_HDPE_Materials
 
             Select Case J
                 Case 0
-                    DateTime.TryParse(Str, L(I).ET(K).T)
+                    L(I).ET(K).T = Str
                 Case 1
                     L(I).ET(K).E = Str
 
