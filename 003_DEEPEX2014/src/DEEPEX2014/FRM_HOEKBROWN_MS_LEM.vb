@@ -186,6 +186,7 @@ Public Class FRM_HOEKBROWN_MS_LEM
 
     Private Sub BTNOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTNOk.Click
         ' Hide ends the ShowDialog call in New, which then copies both boxes back into m and s.
+        If Not IsNumeric(Me.TXT_mm_HB.Text) OrElse Not IsNumeric(TXT_s_HB.Text) Then Return
         GetVals = True
         Me.Hide()
     End Sub
