@@ -116,9 +116,24 @@ Public Class FRM_HYDWALE_JOINT_TYPE
     End Sub
 
     Private Sub BTNOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTNOk.Click
+        If Not (IsValidNumber(TXT_J_L1) AndAlso IsValidNumber(TXT_JL_2) AndAlso IsValidNumber(TXT_JL_L3) AndAlso IsValidNumber(TXT_JL_B) AndAlso IsValidNumber(TXT_JL_PIN) AndAlso IsValidNumber(TXT_JL_PinOffset)) Then
+            Me.DialogResult = DialogResult.None
+            Exit Sub
+        End If
         GetValues = True
         Me.Hide()
     End Sub
+
+    Private Function IsValidNumber(ByVal T As TextBox) As Boolean
+        Try
+            Dim v As Double = CDbl(T.Text)
+            Return True
+        Catch ex As Exception
+            T.Focus()
+            T.SelectAll()
+            Return False
+        End Try
+    End Function
 
     Private Sub BTNCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTNCancel.Click
         Me.Hide()
