@@ -162,6 +162,17 @@ Partial Public Class FRM_HeelBlocks
     End Sub
 
     Private Sub BTNOk_Click(sender As Object, e As EventArgs) Handles BTNOk.Click
+        For Each T As Control In New Control() {TXT_X, TXT_Z, TXT_3D}
+            ' A continuous block hides the 3D panel, so its box is not checked then.
+            If T Is TXT_3D AndAlso CHK_IsContinous.Checked Then Continue For
+            Try
+                Dim V As Double = CDbl(T.Text)
+                ErrorProvider1.SetError(T, "")
+            Catch ex As Exception
+                ErrorProvider1.SetError(T, ex.Message)
+                Exit Sub
+            End Try
+        Next
         Me.GetVals = True
         Me.Hide()
     End Sub
