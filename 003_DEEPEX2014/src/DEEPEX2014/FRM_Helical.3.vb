@@ -172,7 +172,8 @@ Partial Public Class FRM_Helical
             Dim i As Integer
             For i = 0 To LST_Tiebacks.Items.Count - 1
                 'check to see it name is unique
-                If StrComp(txtString, Item, CompareMethod.Text) = 0 Then
+                Item = LST_Tiebacks.Items(i)
+                If StrComp(txtString, Item, CompareMethod.Text) = 0 And ComparActive <> i Then
                     Throw New Exception("This helical anchor name already exists. Enter another name.")
                 End If
             Next
@@ -404,9 +405,11 @@ Partial Public Class FRM_Helical
         TXT_Zxx.Text = H.Zxx
         TXT_Qshaft.Text = H.Qshaft
         TXT_Qut.Text = H.QuT
-        ' This reads plate 0, so the anchor must have at least one plate. There is no Try here, so
+        ' This reads plate 0 only when the anchor has at least one plate. There is no Try here, so
         ' an error goes back to the calling handler.
-        TXT_Aeffect.Text = H.MyPlates(0).AhelixEffective
+        If H.MyPlates.Count > 0 Then
+            TXT_Aeffect.Text = H.MyPlates(0).AhelixEffective
+        End If
         TXT_J.Text = H.J
         TXT_Telastic.Text = H.Ty
         TXT_Tplastic.Text = H.Tplastic
