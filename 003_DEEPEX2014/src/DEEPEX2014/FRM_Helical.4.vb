@@ -50,7 +50,7 @@ Partial Public Class FRM_Helical
         ' Coordinates are relative to the form. The button sits in GRB_Torque on the tab control,
         ' so all three offsets are added. Adding the width opens the menu at the button's right
         ' edge.
-        Dim X As Integer = TabControl1.Location.X + sender.location.x + 2 + sender.width
+        Dim X As Integer = TabControl1.Location.X + GRB_Torque.Location.X + sender.location.x + 2 + sender.width
         Dim Y As Integer = TabControl1.Location.Y + GRB_Torque.Location.Y + sender.location.y + 23
 
         Try
