@@ -376,6 +376,7 @@ Partial Public Class FRM_Helical
 
         If Cidx <= 0 Then
             Htemp(myid).HelicalPlateConfigs.Add(mycfg)
+            Cidx = Htemp(myid).HelicalPlateConfigs.Count
 
         Else
             Dim dictidx As Integer
