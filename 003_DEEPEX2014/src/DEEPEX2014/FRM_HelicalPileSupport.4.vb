@@ -35,9 +35,9 @@ Partial Public Class FRM_HelicalPileSupport
             Dim MyMax As String
             ' A non-numeric end stage fails this conversion, and its message is shown on this box.
             Dim MyMaxVal As Integer = TXT_Pr2.Text
-            ' The first stage may go up to the larger of the end stage and the stage count. With
-            ' Pr2 = 5 and 8 stages, the limit is 8.
-            MyMaxVal = Math.Max(MyMaxVal, Project3D.DesignSections(nSectionCur).Nstages)
+            ' The first stage may go up to the smaller of the end stage and the stage count. With
+            ' Pr2 = 5 and 8 stages, the limit is 5.
+            MyMaxVal = Math.Min(MyMaxVal, Project3D.DesignSections(nSectionCur).Nstages)
             Dim MyMin As Integer = 0
             If tmp < MyMin Or tmp > MyMaxVal Then
                 MyMax = "Enter a stage between " & MyMin & " and " & MyMaxVal
@@ -500,7 +500,7 @@ Partial Public Class FRM_HelicalPileSupport
     Private Sub BTN_ToolLuV_Click(sender As Object, e As EventArgs) Handles BTN_ToolLuV.Click
         ' Control locations are relative to their container, so the tab control and group box
         ' offsets are added to place the menu beside the button.
-        Dim mX As Integer = TabControl1.Location.X + sender.location.x + 15 + sender.width
+        Dim mX As Integer = TabControl1.Location.X + GRB_Unbraced.Location.X + sender.location.x + 15 + sender.width
         Dim mY As Integer = TabControl1.Location.Y + GRB_Unbraced.Location.Y + sender.location.y + 23
         CNTM_LuV.Show(Me, mX, mY)
     End Sub
