@@ -50,18 +50,22 @@ Partial Public Class FRM_HelicalPileSupport
     ''' stops drawing without a message.
     ''' </summary>
     Private Sub GraphicsUpdate()
+        Dim G1 As Graphics = Nothing
+        Dim G2 As Graphics = Nothing
         On Error GoTo L0
+        G1 = PictureBox1.CreateGraphics
+        G2 = PictureBox2.CreateGraphics
         ' Index 0 is helical and index 1 is non-helical, and the two type boxes are kept equal.
         If NHsectionType.SelectedIndex = 0 Then
             ' Helical drawing needs all four of these fields numeric; if not, both views are
             ' cleared.
             If IsNumeric(TXT_Dgrout.Text) And IsNumeric(TXT_Lfix.Text) And IsNumeric(TXT_Lfree.Text) And IsNumeric(TXT_ShaftGrout_Offset.Text) Then
                 PileGraphics.addL(TXT_Lfree.Text, TXT_Lfix.Text, Slider2.Value / Slider2.Maximum)
-                PileGraphics.DrawSectionPlot(Project3D.HelicalAnchors(CBX_Index.SelectedIndex), PictureBox1, PictureBox1.CreateGraphics, CHK_ShaftIsGrouted.Checked, CHK_ShaftGroutLimitLength.Checked, TXT_Dgrout.Text, TXT_ShaftGrout_Offset.Text, TXT_Lexternal.Text)
-                PileGraphics.DrawSidePlot(Project3D.HelicalAnchors(CBX_Index.SelectedIndex), PictureBox2, PictureBox2.CreateGraphics, CHK_ShaftIsGrouted.Checked, CHK_ShaftGroutLimitLength.Checked, TXT_Dgrout.Text, TXT_ShaftGrout_Offset.Text, TXT_Lexternal.Text, ScaleToFit.Checked)
+                PileGraphics.DrawSectionPlot(Project3D.HelicalAnchors(CBX_Index.SelectedIndex), PictureBox1, G1, CHK_ShaftIsGrouted.Checked, CHK_ShaftGroutLimitLength.Checked, TXT_Dgrout.Text, TXT_ShaftGrout_Offset.Text, TXT_Lexternal.Text)
+                PileGraphics.DrawSidePlot(Project3D.HelicalAnchors(CBX_Index.SelectedIndex), PictureBox2, G2, CHK_ShaftIsGrouted.Checked, CHK_ShaftGroutLimitLength.Checked, TXT_Dgrout.Text, TXT_ShaftGrout_Offset.Text, TXT_Lexternal.Text, ScaleToFit.Checked)
             Else
-                PileGraphics.DrawEmpty(PictureBox1, PictureBox1.CreateGraphics)
-                PileGraphics.DrawEmpty(PictureBox2, PictureBox2.CreateGraphics)
+                PileGraphics.DrawEmpty(PictureBox1, G1)
+                PileGraphics.DrawEmpty(PictureBox2, G2)
 
             End If
 
@@ -72,15 +76,17 @@ Partial Public Class FRM_HelicalPileSupport
                 PileGraphics.addLandIndex(MySPTemp.Li)
                 ' The section plot gets the slider fraction reversed, while the side plot gets it
                 ' as is. VB "/" gives a fractional result here.
-                PileGraphics.DrawSectionPlotNH(PictureBox1, PictureBox1.CreateGraphics, (1 - Slider2.Value / Slider2.Maximum), MySPTemp, Project3D.NonHelicalSections)
-                PileGraphics.DrawSidePlotNH(MySPTemp, PictureBox2, PictureBox2.CreateGraphics, MySPTemp.Li, Slider2.Value / Slider2.Maximum, Project3D.NonHelicalSections, ScaleToFit.Checked)
+                PileGraphics.DrawSectionPlotNH(PictureBox1, G1, (1 - Slider2.Value / Slider2.Maximum), MySPTemp, Project3D.NonHelicalSections)
+                PileGraphics.DrawSidePlotNH(MySPTemp, PictureBox2, G2, MySPTemp.Li, Slider2.Value / Slider2.Maximum, Project3D.NonHelicalSections, ScaleToFit.Checked)
             Else
-                PileGraphics.DrawEmpty(PictureBox1, PictureBox1.CreateGraphics)
-                PileGraphics.DrawEmpty(PictureBox2, PictureBox2.CreateGraphics)
+                PileGraphics.DrawEmpty(PictureBox1, G1)
+                PileGraphics.DrawEmpty(PictureBox2, G2)
             End If
         End If
 
 L0:
+        If G1 IsNot Nothing Then G1.Dispose()
+        If G2 IsNot Nothing Then G2.Dispose()
     End Sub
 
     Private Sub PictureBox1_Paint(sender As Object, e As PaintEventArgs) Handles PictureBox1.Paint
@@ -260,7 +266,7 @@ L0:
             ' The taper box is editable only when this row and the row above both use sections of
             ' type 3, or both of type 4. Otherwise it is unticked and locked. The first row has
             ' nothing above it to taper from.
-            If DataGridView1.Rows(i - 1).Cells(1).Value = "" Or i - 1 = 0 Or IdonChanged(i) = -1 Then
+            If DataGridView1.Rows(i - 1).Cells(1).Value = "" Or i - 1 = 0 Or IdonChanged(i) = -1 Or IdonChanged(i - 1) = -1 Then
                 DataGridView1.Item(3, i - 1).Value = False
                 DataGridView1.Item(3, i - 1).ReadOnly = True
             ElseIf Project3D.NonHelicalSections(IdonChanged(i)).SectionType = 3 And Project3D.NonHelicalSections(IdonChanged(i - 1)).SectionType = 3 Then
