@@ -90,6 +90,7 @@ Partial Public Class FRM_HelicalPileSupport
                     Dim b As FRM_TaperedInstructions
                     b = New FRM_TaperedInstructions
                     b.ShowDialog()
+                    b.Dispose()
 
                 Else
                     If DataGridView1.Rows(e.RowIndex - 1).Cells(1).Value <> "" Then
@@ -120,6 +121,7 @@ Partial Public Class FRM_HelicalPileSupport
                                 Dim b As FRM_TaperedInstructions
                                 b = New FRM_TaperedInstructions
                                 b.ShowDialog()
+                                b.Dispose()
 
 
                             End If
@@ -141,12 +143,14 @@ Partial Public Class FRM_HelicalPileSupport
                             Dim b As FRM_TaperedInstructions
                             b = New FRM_TaperedInstructions
                             b.ShowDialog()
+                            b.Dispose()
 
                         End If
                     Else
                         Dim b As FRM_TaperedInstructions
                         b = New FRM_TaperedInstructions
                         b.ShowDialog()
+                        b.Dispose()
                     End If
                 End If
 
@@ -350,7 +354,7 @@ Partial Public Class FRM_HelicalPileSupport
                 Dim response As Integer
                 response = MsgBox(msg, MsgBoxStyle.YesNo)
                 ' The field is set to the minimum once the message has been shown.
-                TXT_Lfix.Text = Lfix_Min
+                sender.Text = Lfix_Min
             End If
 
         Catch ex As Exception
@@ -426,7 +430,7 @@ Partial Public Class FRM_HelicalPileSupport
             ' while OK keeps it.
             If Output < 90.0 + 10.0 And Output > 90.0 - 10.0 Then
                 Message = "NOTE: Support is nearly vertical!" & vbCrLf
-                Message = "Do you want to keep this value?"
+                Message &= "Do you want to keep this value?"
                 response = MsgBox(Message, MsgBoxStyle.OkCancel, MyProgName & ": NEAR VERTICAL ANGLE")
                 If response <> vbOK Then
                     Throw New Exception("NEAR VERTICAL ANGLE")
@@ -515,7 +519,9 @@ Partial Public Class FRM_HelicalPileSupport
 
 
                         If Project3D.NonHelicalSections(nSec).SectionType = 3 And
-                           Project3D.NonHelicalSections(nSecPrevious).SectionType = 3 Then
+                           Project3D.NonHelicalSections(nSecPrevious).SectionType = 3 And
+                           Project3D.NonHelicalSections(nSec).getSteelBeamType = 1 And
+                           Project3D.NonHelicalSections(nSecPrevious).getSteelBeamType = 1 Then
 
                             If DataGridView1.Rows(e.RowIndex).Cells(3).EditedFormattedValue = True Then
                                 MySPTemp.Li(e.RowIndex).IsTampered = True
