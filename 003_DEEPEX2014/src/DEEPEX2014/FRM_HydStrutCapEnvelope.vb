@@ -36,8 +36,10 @@ Public Class FRM_HydStrutCapEnvelope
         CHK_isALL.Checked = S.IsAllowable
         CHK_Use.Checked = S.UseCapProfile
         TXT_Name.Text = S.Name
-        ' P's upper bound sets the row count, so L needs at least as many entries.
-        Dim max As Integer = S.P.GetUpperBound(0)
+        ' P's upper bound sets the row count, so L needs at least as many entries. A profile saved
+        ' with no rows is read back with P as Nothing and shows an empty grid.
+        Dim max As Integer = -1
+        If S.P IsNot Nothing Then max = S.P.GetUpperBound(0)
         If max >= 0 Then
             For i As Integer = 0 To max
                 DGV.Rows.Add()
@@ -51,7 +53,9 @@ Public Class FRM_HydStrutCapEnvelope
         S.UseCapProfile = CHK_Use.Checked
         S.Name = TXT_Name.Text
         Dim max As Integer = (DGV.Rows.Count - 1)
-        ' With no real rows, no ReDim runs and S.L and S.P keep their old contents.
+        ' Start empty so that a grid with no real rows clears S.L and S.P.
+        ReDim S.L(-1)
+        ReDim S.P(-1)
         Dim tel As Integer = -1
         If max >= 0 Then
             For i As Integer = 0 To max
