@@ -367,7 +367,7 @@ NextIndex:
             TXT_Tw.Text = MyST.BM.tP
         End If
         If MyST.BM.Type = 2 Then
-            CBX_Pipe.Text = MyST.BM.Section
+            CBX_SectionsHSS.Text = MyST.BM.Section
             RB_HollowSection.Checked = True
             Call EnableBeam(False, False, True)
             LabelTw.Text = "tW"
@@ -456,8 +456,8 @@ NextIndex:
         If RB_HollowSection.Checked Then
             'Check Type
             Dim Indx As Integer = LST_Struts.SelectedIndex
-            ' The type is written straight into the edited copy, so a strut must be selected.
-            MyST1.Item(Indx).MainStrutSection.BM.Type = 2
+            ' The type is written straight into the edited copy, only when a strut is selected.
+            If Indx >= 0 Then MyST1.Item(Indx).MainStrutSection.BM.Type = 2
         End If
 
     End Sub
@@ -497,7 +497,8 @@ NextIndex:
 
         Try
             For j = 0 To LST_Struts.Items.Count - 1
-                If StrComp(nm, strt, CompareMethod.Text) = 0 Then Throw New Exception("This section name already exists. Enter another name.")
+                strt = LST_Struts.Items.Item(j)
+                If j <> i AndAlso StrComp(nm, strt, CompareMethod.Text) = 0 Then Throw New Exception("This section name already exists. Enter another name.")
             Next j
             'Change list beam name
             LST_Struts.Items.Item(i) = nm
