@@ -89,9 +89,9 @@ Partial Public Class FRM_HydraulicStruts
                 ' is cancelled and the message is shown.
                 Dim d2 As Double = sender.text
                 If d1 <> d2 Then
-                    ' Answer is never assigned here, so it is always False. A changed value
-                    ' therefore always cancels the edit while IsCalculated is True, and
-                    ' IsCalculated is only cleared when Answer is True.
+                    ' Answer holds the user's reply. Declining cancels the edit, and accepting
+                    ' clears IsCalculated.
+                    Answer = MSG_ResetCalculation()
                     If Not Answer Then
                         e.Cancel = True
                     Else
@@ -175,6 +175,7 @@ Partial Public Class FRM_HydraulicStruts
                 Dim d1 As Double = Project3D.Struts(K).BM.D
                 Dim d2 As Double = sender.text
                 If d1 <> d2 Then
+                    Answer = MSG_ResetCalculation()
                     If Not Answer Then
                         e.Cancel = True
                     Else
@@ -307,6 +308,7 @@ Partial Public Class FRM_HydraulicStruts
                 Dim d1 As Double = Project3D.Struts(K).BM.E
                 Dim d2 As Double = sender.text
                 If d1 <> d2 Then
+                    Answer = MSG_ResetCalculation()
                     If Not Answer Then
                         e.Cancel = True
                     Else
@@ -339,6 +341,7 @@ Partial Public Class FRM_HydraulicStruts
                 Dim d1 As Double = Project3D.Struts(K).BM.Ixx
                 Dim d2 As Double = sender.text
                 If d1 <> d2 Then
+                    Answer = MSG_ResetCalculation()
                     If Not Answer Then
                         e.Cancel = True
                     Else
@@ -371,6 +374,7 @@ Partial Public Class FRM_HydraulicStruts
                 Dim d1 As Double = Project3D.Struts(K).BM.Iyy
                 Dim d2 As Double = sender.text
                 If d1 <> d2 Then
+                    Answer = MSG_ResetCalculation()
                     If Not Answer Then
                         e.Cancel = True
                     Else
@@ -403,6 +407,7 @@ Partial Public Class FRM_HydraulicStruts
                 Dim d1 As Double = Project3D.Struts(K).BM.k
                 Dim d2 As Double = sender.text
                 If d1 <> d2 Then
+                    Answer = MSG_ResetCalculation()
                     If Not Answer Then
                         e.Cancel = True
                     Else
@@ -435,6 +440,7 @@ Partial Public Class FRM_HydraulicStruts
                 Dim d1 As Double = Project3D.Struts(K).BM.Sxx
                 Dim d2 As Double = sender.text
                 If d1 <> d2 Then
+                    Answer = MSG_ResetCalculation()
                     If Not Answer Then
                         e.Cancel = True
                     Else
@@ -449,6 +455,34 @@ Partial Public Class FRM_HydraulicStruts
             ErrorProvider1.SetError(CType(sender, Control), ex.Message)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Asks, in the program's language, before discarding results. Only OK returns True, and then
+    ''' IsCalculated and every stage's flag are cleared.
+    ''' </summary>
+    Private Function MSG_ResetCalculation() As Boolean
+        Dim msg As String
+        MSG_ResetCalculation = False
+        If IsCalculated Then
+            If LangNumber = 1 Then
+                msg = "Questa azione cancellerà i risultati dell' analisi precedente." & vbCrLf
+                msg = msg & "Si desidera procedere?"
+                Beep()
+                MSG_ResetCalculation = (MsgBox(msg, MsgBoxStyle.OkCancel, MyProgName & ":  Avviso") = MsgBoxResult.Ok)
+            Else
+                msg = "This action will reset project results." & vbCrLf
+                msg = msg & "Do you want to proceed?"
+                Beep()
+                MSG_ResetCalculation = (MsgBox(msg, MsgBoxStyle.OkCancel, MyProgName & ": WARNING") = MsgBoxResult.Ok)
+            End If
+            If MSG_ResetCalculation Then
+                IsCalculated = False
+                For itmp As Integer = 0 To Project3D.DesignSections(nDesignSection).GetNumberOfStages()
+                    Project3D.DesignSections(nDesignSection).Staging(0).S(itmp).IsCalculated = False
+                Next
+            End If
+        End If
+    End Function
 
 End Class
 End Namespace
