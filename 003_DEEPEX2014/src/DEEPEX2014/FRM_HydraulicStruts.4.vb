@@ -149,6 +149,7 @@ Partial Public Class FRM_HydraulicStruts
         f.AnyColor = True
         f.ShowDialog()
         BTN_FreeColor.BackColor = f.Color
+        f.Dispose()
         MyST1(i).MainStrutSection.MyColor = BTN_FreeColor.BackColor
     End Sub
     Private Sub TXT_Zxx_Validated(sender As Object, e As EventArgs) Handles TXT_Zxx.Validated
@@ -318,13 +319,13 @@ Partial Public Class FRM_HydraulicStruts
         MyST1(i).Lconnect = sender.Text
 
     End Sub
-    Private Sub TXT_LhydUnit_Validating(sender As Object, e As CancelEventArgs) Handles TXT_Lhydraulics.Validating
+    Private Sub TXT_LhydUnit_Validating(sender As Object, e As CancelEventArgs) Handles TXT_LhydUnit.Validating
         ' Recommended hydraulic unit length limit is 7, or 2 when UnitSystem is above 1. Exceeding
         ' it only prompts; the user may keep the larger value.
         Dim Max As Double = 7
-        Dim LhydUnit As Double = TXT_Lhydraulics.Text
         Try
             ValidatePositiveNumber(sender)
+            Dim LhydUnit As Double = TXT_Lhydraulics.Text
             If Project3D.GeneralInfo.UnitSystem > 1 Then Max = 2
             Dim Sstr As Double = sender.text
             If Sstr > Max Then
@@ -332,7 +333,7 @@ Partial Public Class FRM_HydraulicStruts
                 ss = ss & "Do you want to use L= " & Max & Project3D.GeneralInfo.UnitL & "?"
                 If MsgBox(ss, MsgBoxStyle.YesNo, MyProgName & ":  Recommendation") = vbYes Then sender.text = Max
             End If
-            If Sstr > LhydUnit Then
+            If Sstr < LhydUnit Then
                 Dim ss As String = "Length of unit must be greater than hydraulics under compression " & LhydUnit & Project3D.GeneralInfo.UnitL
                 ss = ss & "Do you want to use L= " & LhydUnit & Project3D.GeneralInfo.UnitL & "?"
                 MsgBox(ss, MsgBoxStyle.OkOnly, MyProgName & ":  Recommendation")
