@@ -33,7 +33,7 @@ Partial Public Class FRM_HydraulicStruts
             i2 = sect.IndexOf(")")
             ' This cuts from the character before "(" through ")". For example, "PM20X0.5 (STD)"
             ' becomes "PM20X0.5".
-            sect = sect.Remove(i1 - 1, (i2 - i1 + 2))
+            If i1 > 0 AndAlso i2 > i1 Then sect = sect.Remove(i1 - 1, (i2 - i1 + 2))
 
         End If
 
@@ -322,10 +322,17 @@ L2:
     End Sub
 #End Region
 #Region "FUNCTIONS FOR LEFT CHANGE OF AREA DATAGRIDVIEW"
+    ' Index of the transition row being deleted, read before the grid drops the row.
+    Private DeletingTransitionRow As Integer = -1
+
+    Private Sub DGV_LR_DeletingRow(ByVal sender As Object, ByVal e As DataGridViewRowCancelEventArgs) Handles DGV_L.UserDeletingRow, DGV_R.UserDeletingRow
+        DeletingTransitionRow = e.Row.Index
+    End Sub
+
     Private Sub DGV_L_DeleteRow(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowEventArgs) Handles DGV_L.UserDeletedRow
         Dim strutIndex, nRow As Integer
         strutIndex = LST_Struts.SelectedIndex
-        nRow = e.Row.Index
+        nRow = DeletingTransitionRow
         ' The first left transition is never removed from the list.
         If nRow < 1 Then Exit Sub
         MyST1(strutIndex).LeftTransitions.RemoveAt(nRow)
@@ -334,7 +341,7 @@ L2:
     Private Sub DGV_R_DeleteRow(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowEventArgs) Handles DGV_R.UserDeletedRow
         Dim strutIndex, nRow As Integer
         strutIndex = LST_Struts.SelectedIndex
-        nRow = e.Row.Index
+        nRow = DeletingTransitionRow
         MyST1(strutIndex).RightTransitions.RemoveAt(nRow)
 
     End Sub
@@ -528,13 +535,16 @@ L2:
         Dim Result As DialogResult = savestrut.ShowDialog()
         If Result = Windows.Forms.DialogResult.OK Then
             Dim FileNum As Integer = 189
-            ' From here on errors are skipped, so a failed write gives no message.
-            On Error Resume Next
-            Dim Output As String
-            Output = MyST1(selectedInd).ToDataBaseString("~", MyVersion, Project3D.GeneralInfo)
-            FileOpen(FileNum, savestrut.FileName, OpenMode.Output)
-            PrintLine(FileNum, Output)
-            FileClose(FileNum)
+            ' A failed write shows a message.
+            Try
+                Dim Output As String
+                Output = MyST1(selectedInd).ToDataBaseString("~", MyVersion, Project3D.GeneralInfo)
+                FileOpen(FileNum, savestrut.FileName, OpenMode.Output)
+                PrintLine(FileNum, Output)
+                FileClose(FileNum)
+            Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Exclamation, MyProgName)
+            End Try
 
         End If
 
