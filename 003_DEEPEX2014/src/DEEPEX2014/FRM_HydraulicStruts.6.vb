@@ -54,7 +54,7 @@ Partial Public Class FRM_HydraulicStruts
 
                 ' Yes overwrites the section at the current list selection. No appends it as a new
                 ' section.
-                If MsgBox(WarnString, MsgBoxStyle.YesNo, MyProgName & ":  Warning?") = MsgBoxResult.Yes Then
+                If index >= 0 AndAlso MsgBox(WarnString, MsgBoxStyle.YesNo, MyProgName & ":  Warning?") = MsgBoxResult.Yes Then
 
                     MyST1(index) = VirtualStrut
                     LST_Struts.Items(index) = MyST1(index).Name
@@ -170,8 +170,6 @@ Partial Public Class FRM_HydraulicStruts
         End If
     End Sub
     Private Sub BTN_AddSTDL_Click(sender As Object, e As EventArgs) Handles BTN_AddSTDL.Click
-        LST_STDL.Enabled = True
-        TXT_Lstandard.Enabled = True
         Try
             Dim MyIndex As Integer = LST_Struts.SelectedIndex
             ' A new standard length starts at 5 and the list is rebuilt before the last entry is
@@ -179,6 +177,8 @@ Partial Public Class FRM_HydraulicStruts
             MyST1(MyIndex).STDL.Add(5R)
             UpdateHYDstrut(MyST1(MyIndex))
             LST_STDL.SelectedIndex = LST_STDL.Items.Count - 1
+            LST_STDL.Enabled = True
+            TXT_Lstandard.Enabled = True
         Catch ex As Exception
         End Try
     End Sub
