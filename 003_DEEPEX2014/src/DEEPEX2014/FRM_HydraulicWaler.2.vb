@@ -354,7 +354,7 @@ Partial Public Class FRM_HydraulicWaler
 
         HW.Add(NewSection)
         LST_Wales.Items.Add(NewSection.Name)
-        LST_Wales.SelectedIndex = I - 1
+        LST_Wales.SelectedIndex = I
         Lindx.Add(-1)
     End Sub
 
@@ -456,16 +456,20 @@ Partial Public Class FRM_HydraulicWaler
 
         If result = System.Windows.Forms.DialogResult.OK Then
             nFileNum = 189
-            On Error Resume Next
-            DataBaseString = HW(mSel).ToDataBaseString("~", MyVersion, Project3D.GeneralInfo)
+            Try
+                DataBaseString = HW(mSel).ToDataBaseString("~", MyVersion, Project3D.GeneralInfo)
 
-            ' Closing the file number first releases it in case an earlier save left it open.
-            ' FileOpen would fail on a number that is already in use.
-            FileClose(nFileNum)
-            ' OpenMode.Output replaces any existing file of that name.
-            FileOpen(nFileNum, SaveFileDialog1.FileName, OpenMode.Output)
-            PrintLine(nFileNum, DataBaseString)
-            FileClose(nFileNum)
+                ' Closing the file number first releases it in case an earlier save left it open.
+                ' FileOpen would fail on a number that is already in use.
+                FileClose(nFileNum)
+                ' OpenMode.Output replaces any existing file of that name.
+                FileOpen(nFileNum, SaveFileDialog1.FileName, OpenMode.Output)
+                PrintLine(nFileNum, DataBaseString)
+                FileClose(nFileNum)
+            Catch ex As Exception
+                FileClose(nFileNum)
+                MessageBox.Show(ex.Message, "Save", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Try
         End If
 
 
