@@ -32,14 +32,15 @@ Partial Public Class FRM_HydraulicWaler
 
             Dim myWale As HydraulicWale = New HydraulicWale(Project3D.GeneralInfo.UnitSystem, False)
 
-            If (myWale.FromDataBaseString("~", MyVersion, fileloc, Project3D.GeneralInfo)) Then
+            Dim imported As Boolean = myWale.FromDataBaseString("~", MyVersion, fileloc, Project3D.GeneralInfo)
+            If (imported) Then
 
                 myWale.TAG = HydraulicWale.GetNextTag()
 
                 Dim sel As Integer = LST_Wales.SelectedIndex
                 ' HW and LST_Wales are kept parallel, so index i in the list shows HW(i).Name.
                 ' Both branches update the two together.
-                If (MsgBox("Would you like to replace the existing section?", MsgBoxStyle.YesNo, MyProgName + ":  Warning?") = MsgBoxResult.Yes) Then
+                If (sel >= 0 AndAlso MsgBox("Would you like to replace the existing section?", MsgBoxStyle.YesNo, MyProgName + ":  Warning?") = MsgBoxResult.Yes) Then
                     HW.Item(sel) = myWale
                     LST_Wales.Items.Item(sel) = HW.Item(sel).Name
                 Else
@@ -83,6 +84,7 @@ Partial Public Class FRM_HydraulicWaler
 
     Private Sub CHK_ShowJoint_Click(sender As Object, e As EventArgs) Handles CHK_ShowJoint.Click
         Dim sel As Integer = LST_Wales.SelectedIndex
+        If (sel < 0) Then Return
         HW(sel).IncludeJointDetails = CHK_ShowJoint.Checked
     End Sub
     Private Sub CHK_EnableEndJoint_Click(sender As Object, e As EventArgs) Handles CHK_EnableEndJoint.Click
@@ -149,12 +151,13 @@ Partial Public Class FRM_HydraulicWaler
 
             Dim myWale As HydraulicWale = New HydraulicWale(Project3D.GeneralInfo.UnitSystem, False)
 
-            Dim pos As Integer = LST_STDL.SelectedIndex
+            Dim pos As Integer = LST_Wales.SelectedIndex
             ' The section is copied into a scratch object, the file is parsed into that copy, and
             ' it is copied back only if parsing succeeds. A failed parse leaves HW(pos) unchanged.
             HW(pos).Copy(myWale, False)
 
-            If (myWale.JackFromDataBaseString("~", MyVersion, fileloc, Project3D.GeneralInfo)) Then
+            Dim parsed As Boolean = myWale.JackFromDataBaseString("~", MyVersion, fileloc, Project3D.GeneralInfo)
+            If (parsed) Then
                 myWale.Copy(HW(pos), False)
                 UpdateFRM(HW(pos))
             End If
@@ -170,6 +173,7 @@ Partial Public Class FRM_HydraulicWaler
         filedlg.AddExtension = True
 
         Dim sel As Integer = LST_Wales.SelectedIndex
+        If (sel < 0) Then Return
         Dim s As String = CurDir()
 
         ' The section name is offered as the default file name.
@@ -191,6 +195,13 @@ Partial Public Class FRM_HydraulicWaler
             FileOpen(iFile, filedlg.FileName, OpenMode.Output)
             PrintLine(iFile, instring)
             FileClose(iFile)
+            If (Err.Number <> 0) Then
+                If LangNumber <> 1 Then
+                    MsgBox("Jack-ram data could not be saved", MsgBoxStyle.OkOnly, MyProgName + ":  Note")
+                Else
+                    MsgBox("Dati martinetto non salvati", MsgBoxStyle.OkOnly, MyProgName + ":  Note")
+                End If
+            End If
 
         End If
 
@@ -223,6 +234,7 @@ Partial Public Class FRM_HydraulicWaler
         ErrorProvider1.SetError(sender, "")
         Dim strng As String = sender.text
         Dim sel As Integer = LST_Wales.SelectedIndex
+        If (sel < 0) Then Return
         ' The text is converted to the property's type by implicit conversion.
         HW(sel).VCAP_JOINT_ULT = sender.text
         Me.Invalidate()
