@@ -26,7 +26,7 @@ Public Class FRM_InclinometerMomentCalc
 
         UpdateInclList(MyS, LST_SITE_INCL)
         UpdateDSinclino(DS, P3)
-        UpdateInclMomentList(L1, LST_INCL)
+        UpdateInclMomentList(L, LST_INCL)
         ShowDialog()
 
         ' GetVals is True only when OK was pressed. Otherwise L1 keeps the list it was passed.
