@@ -232,7 +232,7 @@ Public Class FRM_InclinometerMomentData
 
             UpdateMgrid(DGV, o)
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -292,6 +292,7 @@ Public Class FRM_InclinometerMomentData
 
             FileClose(157)
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
 
         ' Closes the file even when an exception skipped the close above.
@@ -457,7 +458,7 @@ Public Class FRM_InclinometerMomentData
 
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -485,7 +486,7 @@ Public Class FRM_InclinometerMomentData
         Try
             Dim o As MOD_InclinometerMomentConnector.InclinometerMomentResult = New MOD_InclinometerMomentConnector.InclinometerMomentResult
             GetFRM(o)
-            Dim DEL As Double = CDbl(TXT_Dx.Text)
+            Dim DEL As Double = Val(TXT_Dx.Text)
             If o.dx Is Nothing Then Exit Sub
             If o.dx.Count = 0 Then Exit Sub
             ' All three columns change sign together so fitted values and moments stay consistent
