@@ -7,7 +7,8 @@ Partial Public Class FRM_InclinometerSettings
         ' Only an exact, case-sensitive "Geokon" or any brand starting with "SISGEO" in any case
         ' gets the probe-constant prompt.
         If sender.text = "Geokon" Or sender.text.ToUpper.StartsWith("SISGEO") Then
-            Dim P As Double = TXT_ProbeConstant.Text
+            Dim P As Double
+            Double.TryParse(TXT_ProbeConstant.Text, P)
 
             'not used for Slope Indicator and Digitilt
             If P <> 20000 Then
@@ -87,8 +88,9 @@ Partial Public Class FRM_InclinometerSettings
         ' Bottom elevation is the top minus the instrument depth: top 105.0 and depth 30.0 give
         ' 75.0.
         TXT_CustomTopEL.Text = TBX_Zpos.Text
-        Dim Top As Double = TBX_Zpos.Text
-        Dim Depth As Double = TBX_InstDepth.Text
+        Dim Top As Double
+        Dim Depth As Double
+        If Not Double.TryParse(TBX_Zpos.Text, Top) OrElse Not Double.TryParse(TBX_InstDepth.Text, Depth) Then Exit Sub
         TXT_CustomBottomEL.Text = Top - Depth
     End Sub
 
@@ -115,7 +117,7 @@ Partial Public Class FRM_InclinometerSettings
         Dim DBCopy As String = DBs & DBFileName
         ' The copy is skipped when the picked file is already the site copy. Any older copy is
         ' deleted first because CopyFile without overwrite throws if the target exists.
-        If SelFile <> DBCopy Then
+        If Not String.Equals(SelFile, DBCopy, StringComparison.OrdinalIgnoreCase) Then
             If My.Computer.FileSystem.FileExists(DBCopy) Then
                 My.Computer.FileSystem.DeleteFile(DBCopy)
             End If
