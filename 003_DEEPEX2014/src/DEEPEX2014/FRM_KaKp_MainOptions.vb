@@ -86,7 +86,7 @@ Public Class FRM_KaKp_MainOptions
         ' Global_KpMethod 0 to 3.
         CBX_Ka.SelectedIndex = Global_KaMethod
         CBX_Kp.SelectedIndex = Global_KpMethod
-        Call UpdatePanels(ThrustModeAuto, ThrustUserMode)
+        Call UpdatePanels(ThrustModeAuto, If(RB_Thrust_Manual1.Checked, 1, 0))
 
     End Sub
 
