@@ -160,12 +160,12 @@ Public Class FRM_LEVEL
                     For j = 1 To i
                         EL = Math.Min(Project3D.DesignSections(nSectionCur).Staging(nW).S(MyN).SurfaceR(j).Y, EL)
                     Next
-                ' The wall top is still read from staging 0 here, even though nW is at least 1.
+                ' The wall top is read from the selected staging nW here.
                 Case 2
                     RB_PrestALL.Checked = True
                     RB_PrestFromTo.Enabled = False
                     RB_PrestThisStage.Enabled = False
-                    EL = Project3D.DesignSections(nSectionCur).Staging(0).MyWall.Top
+                    EL = Project3D.DesignSections(nSectionCur).Staging(nW).MyWall.Top
             End Select
             TXT_EL.Text = EL
             Select Case MySide
@@ -232,8 +232,8 @@ Public Class FRM_LEVEL
         Dim LevelsFOBU As Boolean = CHK_Move.GetItemChecked(7)
         Dim EL As Double
 
-        ' For all sections, layers and boreholes are not moved inside the per-section shift.
-        ' Boreholes and layer lines are moved once after the loop instead.
+        ' For all sections, boreholes are not moved inside the per-section shift. They are moved
+        ' once after the loop instead. Move_All moves each section's layer lines.
         If nSECT < 0 Then
             MoveStrati = False
             MoveFocatato = False
@@ -342,11 +342,11 @@ Public Class FRM_LEVEL
                 End If
                 If MySide = 0 Then
                     For j = PI1 To PI2
-                        ' For both sides, the left points are written on staging nW1 - 1 and the
-                        ' right points on staging nW1. nW1 must therefore be at least 1 here.
-                        nF = Project3D.DesignSections(js).Staging(nW1 - 1).S(j).SurfaceL.GetUpperBound(0)
+                        ' For both sides, the left and right points are both written on
+                        ' staging nW1.
+                        nF = Project3D.DesignSections(js).Staging(nW1).S(j).SurfaceL.GetUpperBound(0)
                         For i = 0 To nF
-                            Project3D.DesignSections(js).Staging(nW1 - 1).S(j).SurfaceL(i).Y = L
+                            Project3D.DesignSections(js).Staging(nW1).S(j).SurfaceL(i).Y = L
                         Next
                     Next
                     For j = PI1 To PI2
@@ -377,13 +377,8 @@ Public Class FRM_LEVEL
         js -= 1
         If nSECT < 0 Then
             ' The shift L - EL uses the wall top read from the last section in the loop.
-            Project3D.Borings(0).Move_Borings(0D, L - EL, Project3D.Borings)
-            If Project3D.DesignSections(js).LayerLines.Count = 0 Then
-            Else
-                nF = Project3D.DesignSections(js).LayerLines.Count - 1
-                For i = 0 To nF
-                    Project3D.DesignSections(js).LayerLines(i).Move(0D, L - EL)
-                Next
+            If CHK_Move.GetItemChecked(2) AndAlso Res = 1 Then
+                Project3D.Borings(0).Move_Borings(0D, L - EL, Project3D.Borings)
             End If
         End If
     End Sub
@@ -446,9 +441,9 @@ Public Class FRM_LEVEL
             sender.Text = MyI
             Dim Msg As String
             Dim NN2 As Integer = CInt(TXT_Pr2.Text)
-            ' The upper limit is the larger of the "to" stage and Nstages. For example, with "to"
-            ' = 0 and 5 stages, "from" may be anything from 0 to 5.
-            NN2 = Math.Max(NN2, Project3D.DesignSections(nSectionCur).Nstages)
+            ' The upper limit is the smaller of the "to" stage and Nstages. For example, with "to"
+            ' = 3 and 5 stages, "from" may be anything from 0 to 3.
+            NN2 = Math.Min(NN2, Project3D.DesignSections(nSectionCur).Nstages)
             Dim NN1 As Integer = 0
             If MyI < NN1 Or MyI > NN2 Then
                 Msg = "Enter a stage between " & NN1 & " and " & NN2
