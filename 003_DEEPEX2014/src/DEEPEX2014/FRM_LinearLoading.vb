@@ -144,7 +144,9 @@ Public Class FRM_LinearLoading
         ' multipliers exist.
         If (L.isDynamicExcitation) Then
             CHBX_isdynamic.Checked = True
-            CBX_dynamicMultipliers.SelectedIndex = L.excitationMultiplierId
+            If L.excitationMultiplierId < CBX_dynamicMultipliers.Items.Count Then
+                CBX_dynamicMultipliers.SelectedIndex = L.excitationMultiplierId
+            End If
         Else
 
             ' This preselects the first multiplier so that ticking the box later already has a
@@ -157,6 +159,11 @@ Public Class FRM_LinearLoading
 
 
     Private Sub BTNOk_Click(sender As Object, e As EventArgs) Handles BTNOk.Click
+        If CHK_ApplySameAllStages.Checked AndAlso Not IsNumeric(TXT_q.Text) Then
+            MsgBox("The load value must be a number.", MsgBoxStyle.Critical)
+            TXT_q.Focus()
+            Return
+        End If
         GetVals = True
         ' Hiding ends ShowDialog, and the constructor then reads the still-existing controls.
         Hide()
@@ -211,6 +218,7 @@ Public Class FRM_LinearLoading
                 MsgBox("No time history multipliers have been defined. Define a new time history multiplier.", MsgBoxStyle.Critical)
                 Dim form = New FRM_timeHistories("Multiplier", 0)
                 form.ShowDialog()
+                form.Dispose()
                 ' If the user defined nothing, unticking the box re-enters this handler and hides
                 ' the multiplier controls.
                 If Project3D.TimeHistoryMultipliers.Count = 0 Then
@@ -237,6 +245,7 @@ Public Class FRM_LinearLoading
     Private Sub BTN_editTimeHistory_Click(sender As Object, e As EventArgs) Handles BTN_editTimeHistory.Click
         Dim form = New FRM_timeHistories("Load time histories", 0)
         form.ShowDialog()
+        form.Dispose()
         updateTimeHistoriesCombo()
     End Sub
 
