@@ -676,7 +676,7 @@ Public Class FRM_LoadCombinations
     End Sub
 
     Public Sub DGV_BuildingsValidated(ByVal sender As Object,
-                                      ByVal e As EventArgs) Handles DGV_Buildings.Validated, DGV_Buildings.Validated
+                                      ByVal e As EventArgs) Handles DGV_Buildings.Validated, DGV_Buildings.LostFocus
         ' REMARKS: Store the load behaviors of the grid in the current load combination
         '====================================================
 
@@ -928,6 +928,7 @@ Public Class FRM_LoadCombinations
         ' Load combination no. 1
         Try
             ' Shows the first combination. If none exist, the exception is swallowed.
+            CBX_Name.SelectedIndex = 0
             UpdateForm_FromLC(MyLC(0))
 
         Catch ex As Exception
