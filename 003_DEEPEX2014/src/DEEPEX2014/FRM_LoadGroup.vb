@@ -81,7 +81,7 @@ Public Class FRM_LoadGroup
     Private Sub GetBasicFRM(ByRef L As Object, ByRef MyN1 As Integer)
 
         If Not MyL.MyLoads Is Nothing Then
-            getForm(MyL.MyLoads(LST.SelectedIndex))
+            If LST.SelectedIndex >= 0 Then getForm(MyL.MyLoads(LST.SelectedIndex))
 
             For nl As Integer = 0 To MyL.MyLoads.Count - 1
                 If MyL.MyLoads(nl).IsSameAllStages Then
@@ -235,7 +235,7 @@ Public Class FRM_LoadGroup
         L.Type = CBX_Type.SelectedIndex
         L.IsSameAllStages = CHK_ApplySameAllStages.Checked
         L.isDynamicExcitation = CHBX_isdynamic.Checked
-        If L.isDynamicExcitation Then
+        If L.isDynamicExcitation AndAlso CBX_dynamicMultipliers.SelectedIndex > -1 Then
             L.excitationMultiplierId = CBX_dynamicMultipliers.SelectedIndex
         End If
 
@@ -257,6 +257,7 @@ Public Class FRM_LoadGroup
                 L.VAL(nl).FY = DGV.Item(3, nl).Value
                 L.VAL(nl).Mxx = DGV.Item(4, nl).Value
                 L.VAL(nl).Myy = DGV.Item(5, nl).Value
+                L.VAL(nl).Mzz = DGV.Item(6, nl).Value
             Next
         Else
             For nl = 0 To L.VAL.Count - 1
@@ -266,6 +267,7 @@ Public Class FRM_LoadGroup
                 L.VAL(nl).FX = TXT_Fx.Text
                 L.VAL(nl).Mxx = TXT_Mx.Text
                 L.VAL(nl).Myy = TXT_My.Text
+                L.VAL(nl).Mzz = TXT_Mz.Text
             Next
         End If
     End Sub
@@ -357,7 +359,7 @@ Public Class FRM_LoadGroup
         PassSameLoadAllstages1(MyL.MyLoads(n))
     End Sub
 
-    Private Sub TXT_F_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles TXT_Mx.Validating, TXT_Fx.Validating, TXT_Fz.Validating
+    Private Sub TXT_F_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles TXT_Mx.Validating, TXT_Fx.Validating, TXT_Fz.Validating, TXT_Fyy.Validating, TXT_My.Validating, TXT_Mz.Validating
         Try
             ValidateNumber(sender)
         Catch ex As Exception
@@ -414,7 +416,8 @@ Public Class FRM_LoadGroup
         Dim i As Integer
         Try
             For i = 0 To LST.Items.Count - 1
-                If StrComp(s, s1, CompareMethod.Text) = 0 Then
+                s1 = MyL.MyLoads(i).Name
+                If i <> i1 AndAlso StrComp(s, s1, CompareMethod.Text) = 0 Then
                     Throw New Exception("This load name already exists. Enter another name.")
                 Else
                 End If
@@ -438,7 +441,7 @@ Public Class FRM_LoadGroup
             Dim s As String = sender.Text
             Dim si As String
             For i = 1 To iList
-                si = LST.Items.Item(i - 1)
+                si = MyL.MyLoads(i - 1).Name
                 ' The selected entry is skipped, so a load can keep its own name.
                 If StrComp(s.ToUpper, si.ToUpper, CompareMethod.Text) = 0 And Node <> i - 1 Then
                     Throw New Exception("Load name must be unique.")
@@ -512,6 +515,7 @@ Public Class FRM_LoadGroup
                 Dim f As FRM_timeHistories
                 f = New FRM_timeHistories("Dynamic multiplier", 0)
                 f.ShowDialog()
+                f.Dispose()
 
                 ' Clearing the checkbox here runs this handler again with Checked False. That run
                 ' resets isDynamicExcitation and hides the multiplier controls.
@@ -547,6 +551,7 @@ Public Class FRM_LoadGroup
         Dim f As FRM_timeHistories
         f = New FRM_timeHistories("Dynamic multiplier", 0)
         f.ShowDialog()
+        f.Dispose()
         ' Refilling clears the selection. The handler below ignores -1, so the load keeps its
         ' stored id.
         updateTimeHistoriesCombo()
