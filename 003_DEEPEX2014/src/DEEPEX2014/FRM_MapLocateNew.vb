@@ -190,10 +190,11 @@ Public Class FRM_MapLocateNew
             ' M.Img only decides whether to load; the picture is always read from the fixed map
             ' file. A missing file leaves the box empty.
             If M.Img IsNot Nothing Then
-                Dim fstr As IO.StreamReader = New IO.StreamReader(MapReference.MapDirectory & MapReference.MapImageFileName)
-                Dim b As Bitmap = Bitmap.FromStream(fstr.BaseStream)
-                fstr.Close()
-                BTN_Regen.Image = b
+                Using fstr As IO.StreamReader = New IO.StreamReader(MapReference.MapDirectory & MapReference.MapImageFileName)
+                    Dim b As Bitmap = Bitmap.FromStream(fstr.BaseStream)
+                    fstr.Close()
+                    BTN_Regen.Image = b
+                End Using
             End If
         Catch ex As Exception
 
@@ -345,6 +346,7 @@ Public Class FRM_MapLocateNew
 
         ' Img is rebuilt on every paint with the same scale and rotation but without the pixel
         ' offsets. Save Map Image writes this bitmap.
+        Img.Dispose()
         Img = New Bitmap(BTN_Regen.Width, BTN_Regen.Height)
         Dim GRAPH As Graphics = Graphics.FromImage(Img)
         GRAPH.ScaleTransform(omega, omega)
@@ -352,6 +354,7 @@ Public Class FRM_MapLocateNew
         GRAPH.RotateTransform(angle2)
         GRAPH.DrawImage(bmp, CSng((0 - bmp.Width) / 2), CSng((0 - bmp.Height) / 2))
         GRAPH.Save()
+        GRAPH.Dispose()
 
     End Sub
 
@@ -403,7 +406,7 @@ Public Class FRM_MapLocateNew
 
             ' The zip code is not part of the query. With an empty street, Addr starts as Nothing,
             ' the trim below removes only the comma and a leading space remains. If every field is
-            ' empty, StartsWith throws and the empty Catch ends the search silently.
+            ' empty, StartsWith throws and the Catch shows the error.
             If TXT_Address.Text <> "" Then
                 Addr = TXT_Address.Text
             End If
@@ -433,6 +436,7 @@ Public Class FRM_MapLocateNew
                 GMP.Refresh()
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -696,6 +700,7 @@ Public Class FRM_MapLocateNew
         Dim p As Pen = New Pen(Color.Red, 3)
 
         g.DrawLine(p, p1.X, p1.Y, p2.X, p2.Y)
+        p.Dispose()
 
     End Sub
 
