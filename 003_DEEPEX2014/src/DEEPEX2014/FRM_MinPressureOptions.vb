@@ -74,6 +74,10 @@ Public Class FRM_MinPressureOptions
     End Sub
     Private Sub BTNOk_Click(sender As System.Object, e As System.EventArgs) Handles BTNOk.Click
         ' Hide ends ShowDialog but keeps the controls readable for the constructor.
+        If Not (IsNumeric(TXT_AlphaZ.Text) AndAlso IsNumeric(TXT_minKa.Text) AndAlso IsNumeric(TXT_MinSh.Text)) Then
+            MsgBox("Please enter a numeric value.")
+            Return
+        End If
         GetVals = True
         Me.Hide()
     End Sub
@@ -125,8 +129,8 @@ Public Class FRM_MinPressureOptions
     Private Sub GetFRM(ByRef m As MinDrivingPressures)
 
         m.Type = CBX_TYPE.SelectedIndex
-        ' CDbl throws on empty or non-numeric text. Stages already written earlier in the loop
-        ' keep their new values.
+        ' OK is accepted only when the three boxes hold numeric text, so CDbl does not throw
+        ' here.
         m.alphaZ = CDbl(TXT_AlphaZ.Text)
         m.minKa = CDbl(TXT_minKa.Text)
         m.minSh = CDbl(TXT_MinSh.Text)
@@ -153,6 +157,9 @@ Public Class FRM_MinPressureOptions
                 PAN_1.Visible = False
                 PAN_2.Visible = False
             Case 5 ' WMATA 29H (psf) applicable to WMATA apparent pressures only
+                PAN_1.Visible = False
+                PAN_2.Visible = False
+            Case 6
                 PAN_1.Visible = False
                 PAN_2.Visible = False
             Case 7 ' Chicago CTA 2017, Adjacent Construction Manual (30psf above water)
