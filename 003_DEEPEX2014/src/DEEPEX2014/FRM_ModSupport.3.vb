@@ -278,8 +278,8 @@ Partial Public Class FRM_ModSupport
             CorrelationValuePicker1.showPanel(False)
             DGV_SLabs.Enabled = False
             ' AndAlso stops the check before the section and stage lookups when there is no
-            ' section. The remaining And operators evaluate all of their operands.
-            If nSectionCur >= 0 AndAlso SP.Type = 3 And Project3D.DesignSections(nSectionCur).Stages(MyStage).IsCalculated = True And Project3D.DesignSections(nSectionCur).IsCalculated = True Then
+            ' section, and evaluates each later operand only when the earlier ones are true.
+            If nSectionCur >= 0 AndAlso SP.Type = 3 AndAlso Project3D.DesignSections(nSectionCur).Stages(MyStage).IsCalculated = True AndAlso Project3D.DesignSections(nSectionCur).IsCalculated = True Then
                 CorrelationValuePicker1.Visible = True
                 CorrelationValuePicker1.Enabled = True
                 LAB_EnvelopeNo.Visible = False
@@ -407,7 +407,7 @@ Partial Public Class FRM_ModSupport
             LAB_TEMP.Text = "C"
         End If
         LAB_DX20.Text = MyI.UnitD
-        LAB_WL10.Text = (LAB_SP1.Text = (MyI.UnitF & "/" & MyI.UnitF))
+        LAB_WL10.Text = MyI.UnitF & "/" & MyI.UnitL
         LAB_F50.Text = MyI.UnitF
     End Sub
 End Class
