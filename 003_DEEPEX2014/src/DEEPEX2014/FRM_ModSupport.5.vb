@@ -55,9 +55,12 @@ Partial Public Class FRM_ModSupport
                 End Select
                 ' This falls back to the first entry when the stored index is past the list. For
                 ' example, with 3 sections (upperbound 2) and MySPIndex 5, entry 0 is selected. On
-                ' an empty list, setting index 0 throws, and the empty Catch then skips every
-                ' later step in the block.
-                If MySPIndex <= upperbound Then CBX_Index.SelectedIndex = MySPIndex Else CBX_Index.SelectedIndex = 0
+                ' an empty list nothing is selected.
+                If MySPIndex <= upperbound Then
+                    CBX_Index.SelectedIndex = MySPIndex
+                ElseIf upperbound >= 0 Then
+                    CBX_Index.SelectedIndex = 0
+                End If
 
                 EnableGRBoxes(False)
                 ' The position is the wall's X plus its full width W. For example, X = 2.0 and W =
@@ -116,7 +119,7 @@ Partial Public Class FRM_ModSupport
 
                 CBX_SectionType.Visible = True
             Catch ex As Exception
-
+                MessageBox.Show(ex.Message)
             End Try
 
             ' This runs after the Try, even when an exception cut the block short. It also
@@ -165,7 +168,11 @@ Partial Public Class FRM_ModSupport
                             CBX_Index.Items.Add(Project3D.HydraulicStruts.Item(i).Name)
                         Next
                 End Select
-                If MySPIndex <= upperbound Then CBX_Index.SelectedIndex = MySPIndex Else CBX_Index.SelectedIndex = 0
+                If MySPIndex <= upperbound Then
+                    CBX_Index.SelectedIndex = MySPIndex
+                ElseIf upperbound >= 0 Then
+                    CBX_Index.SelectedIndex = 0
+                End If
 
                 ShowStrutSlabBoxes(False, False, False, False)
                 Me.EfgGroupBox10.Visible = False
@@ -208,7 +215,7 @@ Partial Public Class FRM_ModSupport
 
                 CBX_SectionType.Visible = True
             Catch ex As Exception
-
+                MessageBox.Show(ex.Message)
             End Try
 
             ' This is set after the Try, so the heel block panel shows whenever a raker is picked.
@@ -321,7 +328,11 @@ Partial Public Class FRM_ModSupport
                 For i = 0 To UpperBound
                     CBX_Index.Items.Add(Project3D.Slabs(i).Name)
                 Next
-                If MySPIndex <= UpperBound Then CBX_Index.SelectedIndex = MySPIndex Else CBX_Index.SelectedIndex = 0
+                If MySPIndex <= UpperBound Then
+                    CBX_Index.SelectedIndex = MySPIndex
+                ElseIf UpperBound >= 0 Then
+                    CBX_Index.SelectedIndex = 0
+                End If
                 ' The thermal group stays enabled for slabs, because nothing later in this branch
                 ' disables GroupBox1.
                 ShowStrutSlabBoxes(True, True, True, False) ' Always go back to default
@@ -400,6 +411,7 @@ Partial Public Class FRM_ModSupport
                 If Project3D.DesignSections(nx).Supports(MySPindexNew).WallIndexEnd < 0 Then usebase = True Else usebase = False
 
             Catch ex As Exception
+                MessageBox.Show(ex.Message)
             End Try
 
             CBX_Permanent.Visible = False
@@ -523,7 +535,7 @@ Partial Public Class FRM_ModSupport
                 CHK_NonLinear.Visible = Project3D.DesignSections(nx).UseSprings
 
             Catch ex As Exception
-                TXT_X.Text = Project3D.DesignSections(nx).Staging(MySP.WallIndex).MyWall.X + (Project3D.DesignSections(nx).Staging(MySP.WallIndex).MyWall.W / 2)
+                MessageBox.Show(ex.Message)
                 ' On any failure in the block, the section list is left disabled.
                 CBX_Index.Enabled = False
             End Try
@@ -617,10 +629,12 @@ Partial Public Class FRM_ModSupport
             ' This is recomputed from the list itself, so a TYP matching none of the cases gives
             ' -1 here.
             UpperBound = CBX_Index.Items.Count - 1
-            ' The list must hold at least one entry unless MySPIndex is -1. Setting index 0 on an
-            ' empty ComboBox throws, and this handler has no Try, so the exception reaches the
-            ' caller.
-            If MySPIndex <= UpperBound Then CBX_Index.SelectedIndex = MySPIndex Else CBX_Index.SelectedIndex = 0
+            ' On an empty list no entry is selected, since this handler has no Try.
+            If MySPIndex <= UpperBound Then
+                CBX_Index.SelectedIndex = MySPIndex
+            ElseIf UpperBound >= 0 Then
+                CBX_Index.SelectedIndex = 0
+            End If
 
             EnableGRBoxes(False)
             TXT_X.Text = Project3D.DesignSections(nx).Staging(MySP.WallIndex).MyWall.X + Project3D.DesignSections(nx).Staging(MySP.WallIndex).MyWall.W
