@@ -245,9 +245,9 @@ Partial Public Class FRM_ModSupport
                     Project3D.Steel, Project3D.Concrete, Project3D.RebarSteel, _
                     Project3D.UserMat) ' Change materials combo list
         ' The list was replaced, so the previous index may not exist. Selecting the first entry
-        ' also updates tempMatIndex through its handler. This needs the chosen type to have at
-        ' least one material.
-        CBX_ELPL_MatIndex.SelectedIndex = 0
+        ' also updates tempMatIndex through its handler. With no material for the chosen type
+        ' nothing is selected.
+        If CBX_ELPL_MatIndex.Items.Count > 0 Then CBX_ELPL_MatIndex.SelectedIndex = 0
     End Sub
 
     Private Sub CHK_ELPL_UseMaterial_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles CHK_ELPL_UseMaterial.CheckedChanged
@@ -622,7 +622,7 @@ Partial Public Class FRM_ModSupport
     Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles Button1N.Click
         ' Adds the containers' offsets so the menu opens just right of the clicked button in form
         ' coordinates. Moving the button into another container changes this sum.
-        Dim x As Integer = TabControl1.Location.X + sender.location.x + 2 + sender.width
+        Dim x As Integer = TabControl1.Location.X + EfgGroupBox1.Left + GRB_5.Left + sender.location.x + 2 + sender.width
         Dim y As Integer = TabControl1.Location.Y + EfgGroupBox1.Top + GRB_5.Top + sender.location.y + 23
         CNTM_Alpha.Show(Me, x, y)
 
