@@ -163,7 +163,7 @@ Public Class FRM_ModelOptimizer
         Dim nS As Integer
         Dim nV As Integer
         nS = COL_SUP.Items.Count - 1
-        D.Item(0, i).Value = COL_SUP.Items(Math.Min(tempV.SupportIndex + 1, nS + 1))
+        D.Item(0, i).Value = COL_SUP.Items(Math.Min(tempV.SupportIndex + 1, nS))
         If tempV.UseElevation = True Then
             D.Item(1, i).Value = 1
         Else
@@ -171,7 +171,7 @@ Public Class FRM_ModelOptimizer
         End If
         ' The elevation cell is filled only when the row points to an existing support. "Not
         ' selected" (index -1) leaves it empty.
-        If tempV.SupportIndex <= nS And tempV.SupportIndex >= 0 Then D.Item(2, i).Value = Project3D.DesignSections(nDesignSection).Supports(tempV.SupportIndex).Z
+        If tempV.SupportIndex < nS And tempV.SupportIndex >= 0 Then D.Item(2, i).Value = Project3D.DesignSections(nDesignSection).Supports(tempV.SupportIndex).Z
         D.Item(3, i).Value = tempV.TOPZ
         D.Item(4, i).Value = tempV.BOTZ
         D.Item(5, i).Value = "Edit"
@@ -222,6 +222,7 @@ Public Class FRM_ModelOptimizer
     Private Sub DGV_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles DGV.CellContentClick
         Dim i As Integer
         i = e.RowIndex
+        If i < 0 Then Exit Sub
         If DGV.Rows(i).IsNewRow = True Then Exit Sub
         Dim j As Integer
         j = e.ColumnIndex
@@ -236,7 +237,7 @@ Public Class FRM_ModelOptimizer
     Private Sub DGV_AddRow(sender As Object, e As DataGridViewRowEventArgs) Handles DGV.UserAddedRow
         Dim tempV As New SupportOptimizeVariation
         MyOpt.SupportVariations.Add(tempV)
-        UpdateDGVrow(MyOpt.SupportVariations.Count, DGV, tempV)
+        UpdateDGVrow(MyOpt.SupportVariations.Count - 1, DGV, tempV)
     End Sub
 
     Private Sub DGV_DeletedRow(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DGV.UserDeletingRow
