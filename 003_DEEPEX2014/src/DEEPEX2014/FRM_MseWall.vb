@@ -76,6 +76,7 @@ Public Class FRM_MseWall
                 ' array's upper bound.
                 Dim LL As Integer = .DesignSections(nSectionCur).MSEwalls.GetUpperBound(0)
                 Call GetSupport(.DesignSections(nSectionCur).MSEwalls(LL), MyStage1, .DesignSections(nSectionCur))
+                Call MOD_DesignSections.UpdateBitmapsNow(.DesignSections, False, nSectionCur)
             End If
         End With
 
@@ -84,7 +85,8 @@ Public Class FRM_MseWall
         Call MOD_Localization.InitFormLocale(Me)
     End Sub
     ''' <summary>
-    ''' Reads the text boxes with CDbl, so an empty or non-numeric box throws here, outside any Try.
+    ''' Reads the text boxes with CDbl; their Validating handlers reject non-numeric text and turn an
+    ''' empty box into 0.
     ''' Builds four points: 0 top face, 1 bottom face, 2 and 3 the back ends of the bottom and top
     ''' widths.
     ''' </summary>
@@ -247,9 +249,6 @@ Public Class FRM_MseWall
             Else
                 GetValues = True
             End If
-            ' This runs while the dialog is still open, before the constructor applies the new
-            ' geometry.
-            Call MOD_DesignSections.UpdateBitmapsNow(.DesignSections, False, nSectionCur)
 
             Me.Hide()
         End With
@@ -371,7 +370,7 @@ Public Class FRM_MseWall
     End Sub
     Private Sub TXT_Xtop_Validating(sender As Object, e As CancelEventArgs) Handles TXT_Xtop.Validating
         Try
-            Dim TT As String = sender.Text
+            Call ValidateNumber(sender)
         Catch ex As Exception
             e.Cancel = True
             ErrorProvider1.SetError(sender, ex.Message)
@@ -393,7 +392,7 @@ Public Class FRM_MseWall
     End Sub
     Private Sub TXT_xbot_Validating(sender As Object, e As CancelEventArgs) Handles TXT_Xbot.Validating
         Try
-            Dim TT As String = sender.Text
+            Call ValidateNumber(sender)
         Catch ex As Exception
             e.Cancel = True
             ErrorProvider1.SetError(sender, ex.Message)
@@ -415,7 +414,7 @@ Public Class FRM_MseWall
     End Sub
     Private Sub TXT_ztop_Validating(sender As Object, e As CancelEventArgs) Handles TXT_Ztop.Validating
         Try
-            Dim TT As String = sender.Text
+            Call ValidateNumber(sender)
         Catch ex As Exception
             e.Cancel = True
             ErrorProvider1.SetError(sender, ex.Message)
@@ -457,7 +456,7 @@ Public Class FRM_MseWall
     End Sub
     Private Sub TXT_zbot_Validating(sender As Object, e As CancelEventArgs) Handles TXT_Zbot.Validating
         Try
-            Dim TT As String = sender.Text
+            Call ValidateNumber(sender)
         Catch ex As Exception
             e.Cancel = True
             ErrorProvider1.SetError(sender, ex.Message)
@@ -479,7 +478,7 @@ Public Class FRM_MseWall
     End Sub
     Private Sub TXT_TopWidth_Validating(sender As Object, e As CancelEventArgs) Handles TXT_TopWidth.Validating
         Try
-            Dim TT As String = sender.Text
+            Call ValidateNumber(sender)
         Catch ex As Exception
             e.Cancel = True
             ErrorProvider1.SetError(sender, ex.Message)
@@ -500,7 +499,7 @@ Public Class FRM_MseWall
     End Sub
     Private Sub TXT_botWidth_Validating(sender As Object, e As CancelEventArgs) Handles TXT_BotWidth.Validating
         Try
-            Dim TT As String = sender.Text
+            Call ValidateNumber(sender)
         Catch ex As Exception
             e.Cancel = True
             ErrorProvider1.SetError(sender, ex.Message)
@@ -522,7 +521,7 @@ Public Class FRM_MseWall
     End Sub
     Private Sub TXT_Alphabase_Validating(sender As Object, e As CancelEventArgs) Handles TXT_AlphaBase.Validating
         Try
-            Dim TT As String = sender.Text
+            Call ValidateNumber(sender)
         Catch ex As Exception
             e.Cancel = True
             ErrorProvider1.SetError(sender, ex.Message)
@@ -563,8 +562,8 @@ Public Class FRM_MseWall
             Dim LL As Integer = MyW.MyBlockRows.Count - 1
             MyI.Left = Math.Min(MyW.MyBlockRows(LL).Blocks(0).X(3), MyW.MyBlockRows(0).Blocks(0).X(0))
             MyI.Right = Math.Max(MyW.MyBlockRows(LL).Blocks(0).X(3), MyW.MyBlockRows(0).Blocks(0).X(1))
-            MyI.Top = Math.Max(MyW.MyBlockRows(LL).Blocks(0).X(2), MyW.MyBlockRows(LL).Blocks(0).Y(3))
-            MyI.Bottom = Math.Min(MyW.MyBlockRows(0).Blocks(0).Y(0), MyW.MyBlockRows(0).Blocks(0).X(1))
+            MyI.Top = Math.Max(MyW.MyBlockRows(LL).Blocks(0).Y(2), MyW.MyBlockRows(LL).Blocks(0).Y(3))
+            MyI.Bottom = Math.Min(MyW.MyBlockRows(0).Blocks(0).Y(0), MyW.MyBlockRows(0).Blocks(0).Y(1))
             ' The smaller scale is used so both extents fit. Example: 366 px over 10 gives 36.6,
             ' and 436 px over 8 gives 54.5, so 36.6 is used.
             MyScale = Me.PIC_Draw1.Width / (MyI.Right - MyI.Left)
@@ -582,6 +581,9 @@ Public Class FRM_MseWall
             MyW.Draw(g, MyStage1, 0, 0, MyGSet, MyI, False, 0, False, MyFontMedium)
         Catch ex As Exception
 
+        Finally
+            pmy.Dispose()
+            g.Dispose()
         End Try
 
     End Sub
