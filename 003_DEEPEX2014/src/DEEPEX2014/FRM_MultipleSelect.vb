@@ -417,6 +417,7 @@ Public Class FRM_MultipleSelect
         Dim Ans As Integer
 
         nI1 = LST_Items.SelectedIndex
+        If nI1 < 0 Then Exit Sub
 
         Msg = "Are you sure you want to erase this item?"
         Beep()    ' Sound the warning alarm.
@@ -437,16 +438,16 @@ Public Class FRM_MultipleSelect
                 '---------------------------------------------------------------------------
                 If RB_LineLoads.Checked Then
                     Erase_LineLoad(L(nI1), Project3D.DesignSections(nSectionCur).LineLoads)
-                    ResetCalculated(Project3D.DesignSections(nSectionCur).Staging(0).S, L(nI1), True)
+                    ResetCalculated(Project3D.DesignSections(nSectionCur).Staging(0).S, Project3D.DesignSections(nSectionCur).StageCur, True)
                 Else
                     '---------------------------------------------------------------------------
                     '        W A L L   S U P P O R T S
                     '---------------------------------------------------------------------------
                     If RB_Supports.Checked Then
                         ' The support is erased only when this returns True; on False nothing is
-                        ' erased and no results are reset. It is given the list position, not the
-                        ' SP entry.
-                        If Project3D_Deep.HandleDeleting2DSupportFor3DwaleSegments(Project3D, nSectionCur, nI1) Then
+                        ' erased and no results are reset. It is given the same SP entry that is
+                        ' erased.
+                        If Project3D_Deep.HandleDeleting2DSupportFor3DwaleSegments(Project3D, nSectionCur, SP(nI1)) Then
                             Erase_Support(SP(nI1), Project3D.DesignSections(nSectionCur).Supports, Project3D.DesignSections(nSectionCur), True, Project3D)
                             ResetCalculated(Project3D.DesignSections(nSectionCur).Staging(0).S, Project3D.DesignSections(nSectionCur).StageCur, True)
                             Exit Sub
