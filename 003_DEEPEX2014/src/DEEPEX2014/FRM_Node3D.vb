@@ -64,6 +64,7 @@ Public Class FRM_Node3D
         End Try
     End Sub
     Private Sub BTNOk_Click(sender As Object, e As EventArgs) Handles BTNOk.Click
+        If Not (IsNumeric(TXT_X.Text) AndAlso IsNumeric(TXT_Y.Text) AndAlso IsNumeric(TXT_Z.Text)) Then Exit Sub
         GetValues = True
         Me.Hide()
     End Sub
