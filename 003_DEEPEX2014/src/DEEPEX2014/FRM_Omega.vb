@@ -64,8 +64,8 @@ Public Class FRM_Omega
             Wtemp.omega = TempOmega
 
             'Copy Elements and sections back to the original structure
-            Copy_Concrete_Elements(ELtemp, Elements_Columns(El_Ind))
             CopySections(Wtemp, ELtemp.Sections(Sec_Ind))
+            Copy_Concrete_Elements(ELtemp, Elements_Columns(El_Ind))
         End If
     End Sub
 
@@ -108,8 +108,13 @@ Public Class FRM_Omega
     End Sub
 
     Private Sub BTNOk_Click(sender As Object, e As EventArgs) Handles BTNOk.Click
+        Try
+            ValidatePositiveNumber(TXT_Omega)
+        Catch ex As Exception
+            ErrorProvider1.SetError(TXT_Omega, ex.Message)
+            Return
+        End Try
         GetVals = True
-        ValidatePositiveNumber(TXT_Omega)
         Me.Hide()
     End Sub
 
@@ -184,7 +189,7 @@ Public Class FRM_Omega
 
         Dim Test As String
         Dim isNum As Boolean
-        Dim TestVal As Long
+        Dim TestVal As Double
 
         Test = CType(sender.Text, String)
 
@@ -194,8 +199,8 @@ Public Class FRM_Omega
         End If
         If isNum = True Then
 
-            ' CLng rounds to a whole number, so "-0.4" becomes 0 and passes this check.
-            TestVal = CLng(sender.Text)
+            ' CDbl keeps the decimals, so "-0.4" stays negative and fails this check.
+            TestVal = CDbl(sender.Text)
             If TestVal < 0 Then
                 Throw New System.Exception(
                     "Enter a positive value")
