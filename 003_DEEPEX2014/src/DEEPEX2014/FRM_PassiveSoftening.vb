@@ -166,6 +166,11 @@ Public Class FRM_PassiveSoftening
     End Sub
 
     Private Sub BTNOk_Click(sender As Object, e As EventArgs) Handles BTNOk.Click
+        If Not IsNumeric(TXT_DepthIgnore.Text) Then
+            TXT_DepthIgnore.Focus()
+            TXT_DepthIgnore.SelectAll()
+            Return
+        End If
         ' Hide ends ShowDialog but keeps the controls alive, so GetForm can still read them after
         ' it returns.
         GetVals = True
