@@ -53,7 +53,7 @@ Public Class FRM_PlanImages
             Dim myppi As New ProjectPlanImage()
             ppi.CopyTo(myppi)
 
-            P.Add(ppi)
+            P.Add(myppi)
             LST.Items.Add(ppi.Name)
 
         Next
@@ -181,7 +181,12 @@ Public Class FRM_PlanImages
                 n = ProjectPlanImage.PlanImageDirectory & n
                 ' Copying fails with an exception if a file with this name already exists in the
                 ' folder.
-                My.Computer.FileSystem.CopyFile(myDialog.FileName, n)
+                Try
+                    My.Computer.FileSystem.CopyFile(myDialog.FileName, n)
+                Catch ex As IO.IOException
+                    MsgBox(ex.Message)
+                    Exit Sub
+                End Try
                 ppi.UseAbsoluteFilePath = False
             End If
             P.Add(ppi)
@@ -247,7 +252,7 @@ Public Class FRM_PlanImages
             Dim N As String
             N = ProjectPlanImage.PlanImageDirectory & P(vSelInd).GetShortFileName
             My.Computer.FileSystem.CopyFile(P(vSelInd).ImgName, N)
-            P(vSelInd).ImgName = N
+            P(vSelInd).ImgName = P(vSelInd).GetShortFileName
         End If
         P(vSelInd).UseAbsoluteFilePath = CHK_UseAbsDir.Checked
     End Sub
