@@ -194,8 +194,9 @@ Public Class FRM_PointList
         Dim K As Int32 = DGR_L.Rows.Count - 1
         ' If the value cannot be converted to Double, the message is shown and e.Cancel keeps
         ' focus in the cell.
+        If Not DGR_L.IsCurrentCellInEditMode Then Exit Sub
         Try
-            Dim T As Double = DGR_L(N, M).Value
+            Dim T As Double = e.FormattedValue
         Catch ex As Exception
             MsgBox(ex.ToString, vbOKOnly, MyProgName & ": Value not acceptable")
             e.Cancel = True
@@ -219,7 +220,13 @@ Public Class FRM_PointList
     ''' </summary>
     Private Sub BTN_MoveUp_Click(sender As Object, e As EventArgs) Handles BTN_MoveUp.Click
 
-        Dim T = CDbl(TXT_MoveUp.Text)
+        Dim T As Double
+        Try
+            T = CDbl(TXT_MoveUp.Text)
+        Catch ex As Exception
+            MsgBox(ex.Message, vbOKOnly, MyProgName & ": Value not acceptable")
+            Exit Sub
+        End Try
         For I = 0 To DGR_L.Rows.Count - 1
             If Not DGR_L.Rows(I).IsNewRow Then
                 Dim N As Double = DGR_L.Item(1, I).Value
