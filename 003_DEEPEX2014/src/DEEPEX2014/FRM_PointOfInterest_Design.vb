@@ -5,13 +5,15 @@ Public Class FRM_PointOfInterest_Design
 
     Friend PT As New List(Of MOD_RoutingTransportation.PointOfInterest)
     Friend PT2 As New List(Of MOD_RoutingTransportation.PointOfInterest)
+    Private CallerPT As List(Of MOD_RoutingTransportation.PointOfInterest)
     ''' <summary>
     ''' Shows itself modally from the constructor, so New returns only after OK or Cancel hides the
-    ''' form. PT is the caller's list itself, so SaveDGV edits it in place.
+    ''' form. PT is a working copy of the caller's list; OK writes it back into the caller's list.
     ''' </summary>
     Friend Sub New(ByRef o As List(Of MOD_RoutingTransportation.PointOfInterest))
         InitializeComponent()
-        PT = o
+        CallerPT = o
+        PT = New List(Of MOD_RoutingTransportation.PointOfInterest)(o)
 
         InitiateDGV()
         Me.ShowDialog()
@@ -28,6 +30,8 @@ Public Class FRM_PointOfInterest_Design
         GETVALS = True
         Me.Hide()
         SaveDGV()
+        CallerPT.Clear()
+        CallerPT.AddRange(PT)
         InitiateDGV()
 
     End Sub
@@ -49,6 +53,7 @@ Public Class FRM_PointOfInterest_Design
     ''' data rows.
     ''' </summary>
     Friend Sub InitiateDGV()
+        DGV_PontOfInterest.Rows.Clear()
         For i = 0 To PT.Count - 1
             DGV_PontOfInterest.Rows.Add()
 
