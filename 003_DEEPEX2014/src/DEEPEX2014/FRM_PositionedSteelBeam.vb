@@ -61,7 +61,7 @@ Public Class FRM_PositionedSteelBeam
         Dim FRMA As New FRM_AnchorDataBase
         If FRMA.PassValues = True Then
             FRMA.PassToBeam(MyBM.BM)
-            TXT_HYDinn.Text = MyBM.BM.Name
+            TXT_HYDinn.Text = MyBM.BM.DES
             ' The checkbox is also set so that GetFRM does not clear the flag on OK.
             MyBM.IsInternal = True
             CHK_IsInternal.Checked = True
