@@ -207,10 +207,10 @@ Public Class FRM_Prescribed
             sender.Text = myval
 
             Dim str As String
-            ' The upper bound is the larger of the end stage and nStages, so an end stage below
-            ' the start is caught only by TXT_Pr2's check.
+            ' The upper bound is the smaller of the end stage and nStages, so the start stage
+            ' cannot pass the end stage.
             Dim maxvalue As Integer = TXT_Pr2.Text
-            maxvalue = Math.Max(maxvalue, nStages)
+            maxvalue = Math.Min(maxvalue, nStages)
             Dim minvalue As Integer = 0
             If myval < minvalue Or myval > maxvalue Then
                 str = "Enter a stage between " & minvalue & " and " & maxvalue
