@@ -128,6 +128,7 @@ Public Class FRM_ProjectArea
     Private Sub DGV_INT_AddRow(sender As Object, e As DataGridViewRowEventArgs) Handles DGV_Int.UserAddedRow
         Dim row = LST.SelectedIndex
         Dim numRow = e.Row.Index
+        If row < 0 Then Exit Sub
         ' A zeroed point is added for every new grid row, so PT index and grid row index stay
         ' matched. Deletion relies on that match.
         p.IntHoles(row).PT.Add(New sNodeCl() With {.x = 0, .y = 0})
@@ -183,6 +184,8 @@ Public Class FRM_ProjectArea
 
         p.IntHoles.Add(pn)
         LST.Items.Add(pn.Name)
+        LST.Enabled = True
+        LST.SelectedIndex = LST.Items.Count - 1
         DGV_Int.Enabled = True
         BTN_DEL.Enabled = True
     End Sub
