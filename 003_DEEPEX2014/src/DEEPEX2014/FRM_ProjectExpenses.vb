@@ -30,8 +30,8 @@ Public Class FRM_ProjectExpenses
     ''' </summary>
     Dim MyCellY(5) As Integer
     ''' <summary>
-    ''' Index of the grid last pressed with the mouse. Only the MouseDown handlers set it, so Copy,
-    ''' Paste and CurrentCellChanged all act on that grid, whichever tab is showing.
+    ''' Index of the grid last pressed with the mouse. Only the MouseDown handlers set it, so Copy
+    ''' and Paste act on that grid, whichever tab is showing.
     ''' </summary>
     Dim iGR As Integer
     ''' <summary>
@@ -321,8 +321,9 @@ Public Class FRM_ProjectExpenses
         Dim MS As String
         Dim jmax As Integer = 9
         j = 0
-        ' Row count comes from the table, while values come from the grid by the same row index.
-        imax = Egrid(j).Rows.Count - 1
+        ' Row count comes from the table's default view, which the grid shows, and values come
+        ' from the grid by the same row index.
+        imax = Egrid(j).DefaultView.Count - 1
         EE(j).EXP.Clear()
         EE(j).EXP.Clear()
         For i = 0 To imax
@@ -417,7 +418,7 @@ Public Class FRM_ProjectExpenses
 
         ' Wall tab, DGR_1 into EE(1), with the same field mapping as the General tab.
         j = 1
-        imax = Egrid(j).Rows.Count - 1
+        imax = Egrid(j).DefaultView.Count - 1
         EE(j).EXP.Clear()
         For i = 0 To imax
             EE(j).EXP.Add(New Expense())
@@ -502,7 +503,7 @@ Public Class FRM_ProjectExpenses
 
         ' Support tab, DGR_2 into EE(2).
         j = 2
-        imax = Egrid(j).Rows.Count - 1
+        imax = Egrid(j).DefaultView.Count - 1
         EE(j).EXP.Clear()
         For i = 0 To imax
             EE(j).EXP.Add(New Expense())
@@ -587,7 +588,7 @@ Public Class FRM_ProjectExpenses
 
         ' Excavation tab, DGR_3 into EE(3).
         j = 3
-        imax = Egrid(j).Rows.Count - 1
+        imax = Egrid(j).DefaultView.Count - 1
         EE(j).EXP.Clear()
         For i = 0 To imax
             EE(j).EXP.Add(New Expense())
@@ -672,7 +673,7 @@ Public Class FRM_ProjectExpenses
 
         ' Dewatering tab, DGR_4 into EE(4).
         j = 4
-        imax = Egrid(j).Rows.Count - 1
+        imax = Egrid(j).DefaultView.Count - 1
         EE(j).EXP.Clear()
         For i = 0 To imax
             EE(j).EXP.Add(New Expense())
@@ -757,7 +758,7 @@ Public Class FRM_ProjectExpenses
         'Other
         j = 5
         ' Other tab, DGR_5 into EE(5).
-        imax = Egrid(j).Rows.Count - 1
+        imax = Egrid(j).DefaultView.Count - 1
         EE(j).EXP.Clear()
         For i = 0 To imax
             EE(j).EXP.Add(New Expense())
@@ -846,11 +847,12 @@ Public Class FRM_ProjectExpenses
     End Sub
 
     ''' <summary>
-    ''' Only DGR_0 raises this handler. It records the new current cell into the slots of grid iGR,
-    ''' so keyboard moves update the position that Copy and Paste use.
+    ''' Every grid raises this handler. It records the new current cell into the slots of the grid
+    ''' that raised it, so keyboard moves update the position that Copy and Paste use.
     ''' </summary>
-    Private Sub myDataGrid_CurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DGR_0.CurrentCellChanged
+    Private Sub myDataGrid_CurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DGR_0.CurrentCellChanged, DGR_1.CurrentCellChanged, DGR_2.CurrentCellChanged, DGR_3.CurrentCellChanged, DGR_4.CurrentCellChanged, DGR_5.CurrentCellChanged
         Dim msg, msgE As String
+        Dim g As Integer = Array.IndexOf(New Object() {DGR_0, DGR_1, DGR_2, DGR_3, DGR_4, DGR_5}, sender)
         Dim Dr, Dc As Integer
         Dc = sender.CurrentCell.ColumnNumber()
         Dr = sender.CurrentCell.RowNumber()
@@ -864,16 +866,16 @@ Public Class FRM_ProjectExpenses
         End Try
 
         'IF IN OLD ROW DATA LESS THAN CURRENT ROW
-        If MyCellY(iGR) > Egrid(iGR).Rows.Count - 1 Then
+        If MyCellY(g) > Egrid(g).Rows.Count - 1 Then
             ' The saved row can exceed the table after rows are removed. It is reset to the
             ' current row before the old cell is read.
-            MyCellY(iGR) = Dr
+            MyCellY(g) = Dr
         End If
         Try
-            Select Case MyCellX(iGR)
+            Select Case MyCellX(g)
                 Case 0
                     Try
-                        msg = sender.Item(MyCellY(iGR), MyCellX(iGR))
+                        msg = sender.Item(MyCellY(g), MyCellX(g))
                         If msg = "" Then
                             msg = " "
                         End If
@@ -891,15 +893,15 @@ Public Class FRM_ProjectExpenses
                 Case 9
             End Select
             ' The new position is stored only after the previous cell was examined above.
-            MyCellX(iGR) = Dc
+            MyCellX(g) = Dc
             Try
-                MyCellY(iGR) = Dr
+                MyCellY(g) = Dr
             Catch
             End Try
         Catch ex As Exception
             msg = "ERROR"
         End Try
-        MyCellY(iGR) = Dr
+        MyCellY(g) = Dr
     End Sub
 
     Private Sub DataGrid0_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DGR_0.MouseDown
@@ -1174,13 +1176,14 @@ Public Class FRM_ProjectExpenses
     Private Sub BTN_Copy_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BTN_Copy.Click
         iGRcopy = iGR
         ' Without a prior click, MyCellY(0) and iGR are both 0, so Copy takes the first row of the
-        ' General tab. On an empty table, Rows(0) throws and the message box below reports it.
+        ' General tab. On an empty table, the view lookup throws and the message box below reports it.
         nRowCopy = MyCellY(iGR)
         ' Copy needs a grid index and a row of zero or more.
         If iGRcopy >= 0 And nRowCopy >= 0 Then
             Try
-                ' Rows(nRowCopy) throws if the row is past the end of the table.
-                CopyRow = Egrid(iGR).Rows(nRowCopy)
+                ' The grid row index is a position in the table's default view, which the grid shows.
+                ' DefaultView(nRowCopy) throws if the row is past the end of the view.
+                CopyRow = Egrid(iGR).DefaultView(nRowCopy).Row
             Catch ex As Exception
                 MsgBox(ex.ToString, , MyProgName & ": ERROR COPYING ROW")
             End Try
