@@ -11,14 +11,14 @@ Partial Public Class FRM_QuickCalcOptions
         If sender.Text.Length = 0 Then
             Throw New Exception("This is a required field")
         End If
-        Dim nTemp As Long
+        Dim nTemp As Double
         Dim bText As String = CStr(sender.Text)
         Dim bval As Boolean = IsNumeric(bText)
         If bval = False Then
             Throw New Exception("Enter a numeric value")
         Else
-            ' Only the sign is checked, on the value converted to Long.
-            nTemp = CLng(sender.Text)
+            ' Only the sign is checked, on the value converted to Double.
+            nTemp = CDbl(sender.Text)
             If nTemp < 0 Then Throw New Exception("Enter a positive value")
         End If
     End Sub
@@ -39,7 +39,7 @@ Partial Public Class FRM_QuickCalcOptions
         End If
     End Sub
 
-    Private Sub TXT_Pr1_Validated(sender As Object, e As EventArgs) Handles TXT_Pr1.Validating
+    Private Sub TXT_Pr1_Validated(sender As Object, e As EventArgs) Handles TXT_Pr1.Validated
         Me.ErrorProvider1.SetError(sender, "")
     End Sub
 
