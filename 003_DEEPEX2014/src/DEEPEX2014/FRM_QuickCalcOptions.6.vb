@@ -130,10 +130,9 @@ Partial Public Class FRM_QuickCalcOptions
                     Next nWallS
 
 
-                    ' This check also runs when "no code" is chosen, because only the
-                    ' multiple-codes choice skips it. It then reads the combo indexes even though
-                    ' the combos are disabled.
-                    If UseMultiCodes = False Then
+                    ' This check runs only for the single-case choice, the one choice that uses
+                    ' the combo indexes.
+                    If UseMultiCodes = False AndAlso UseOneCase = True Then
                         If SoilCodes(I_CodeIndex).S(I_CaseIndex).LinkCaseToSpecificSlopeCase = True Then
                             ' SlopeLinkCase is an index into the cases of the same code, so the
                             ' suggested case belongs to the chosen code.
@@ -149,6 +148,7 @@ Partial Public Class FRM_QuickCalcOptions
                         End If
                     End If
                 Catch ex As Exception
+                    MsgBox(ex.Message, MsgBoxStyle.Exclamation, MyProgName)
                 End Try
 
             Case FRM_QuickCalcOptions.MenuItem.A18
