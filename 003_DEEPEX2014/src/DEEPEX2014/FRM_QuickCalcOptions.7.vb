@@ -259,6 +259,7 @@ Partial Public Class FRM_QuickCalcOptions
             Dim I_LINE As Integer = CBX_LayerLines.SelectedIndex
             Dim FRM_SLINE As FRM_EditSurfaceLine
             FRM_SLINE = New FRM_EditSurfaceLine(Project3D.DesignSections(nDES).LayerLines(I_LINE), Project3D.DesignSections(nDES), nDES, 0)
+            FRM_SLINE.Dispose()
         Catch ex As Exception
 
         End Try
@@ -345,6 +346,7 @@ Partial Public Class FRM_QuickCalcOptions
         Dim h As Integer = 0
         Dim j As Integer = 0
         FRM_ADAPT_Editor = New FRM_Hsoil_EasyEditor(i, h, j)
+        FRM_ADAPT_Editor.Dispose()
     End Sub
     ''' <summary>
     ''' Load runs once per form instance, so if the form is hidden and shown again, the flag is not
@@ -385,7 +387,7 @@ Partial Public Class FRM_QuickCalcOptions
 
     End Sub
     Private Sub CHK_BasalFS_Circular_CheckedChanged(sender As Object, e As EventArgs) Handles CHK_BasalFS_Circular.CheckedChanged
-        GRB_CIRC_BASAL.Visible = CHK_Basal_PrandtlCN.Checked
+        GRB_CIRC_BASAL.Visible = CHK_BasalFS_Circular.Checked
     End Sub
 
 #End Region
