@@ -111,13 +111,14 @@ Partial Public Class FRM_QuickCalcOptions
         If Project3D.DesignSections(nDES1).UseRightWall Then
             CBX_ApplyToWalls.Visible = True
             ' Combo position is the wall number plus one, so wall 0 falls on position 1. A
-            ' negative nWALL leaves the default of 1.
+            ' negative nWALL selects position 0, all walls.
             If nWALL > 0 Then IndexSelect = IndexSelect + nWALL
-            If OptionSelect1 = 17 Then CBX_ApplyToWalls.Enabled = False ' se siamo in basal circolare allora il CBX non deve essere selezionabile
+            If nWALL < 0 Then IndexSelect = 0
+            If OptionSelect = 17 Then CBX_ApplyToWalls.Enabled = False ' se siamo in basal circolare allora il CBX non deve essere selezionabile
             If Project3D.DesignSections(nDES1).GetNumberOfWalls > 1 Then
                 ' se la DS ha piu' di una parete, allora possiamo scegliere quale parete (al posto di right wall), togliamo la 1st Wall only
                 Me.CBX_ApplyToWalls.Items.RemoveAt(2)
-                ' Each wall adds one entry, so the list grows with the wall count of nDES1.
+                ' Each wall after the first adds one entry, so the list grows with the wall count of nDES1.
                 For i = 1 To Project3D.DesignSections(nDES1).GetNumberOfWalls
                     Me.CBX_ApplyToWalls.Items.Add("Wall " & i + 1)
                 Next
