@@ -227,7 +227,7 @@ Partial Public Class FRM_QuickWall
                 '---------------------------------------------------
 
 
-                If PrjTemp.DesignSections(nDSV).GetNumberOfWalls > 1 Then
+                If PrjTemp.DesignSections(nDSV).GetNumberOfWalls > 0 Then
 
                     '---------------------------------------------------
                     If nW1 < PrjTemp.DesignSections(nDSV).GetNumberOfWalls Then
@@ -400,6 +400,7 @@ Partial Public Class FRM_QuickWall
             ShowDialog()
 
             If Getvalues = True Then
+                ItemsChangedB = True
                 GetWallElement(PrjTemp.DesignSections(nDSV).WallElements(nW1))
                 Dim Windex As Integer = PrjTemp.DesignSections(nDSV).WallElements(nW1).WallIndex
 
@@ -444,11 +445,14 @@ losts:
     ''' </summary>
     Private Sub DrawToWalLToBMP(ByRef W As Wall, ByRef Wi As WallInstance)
 
+        Dim oldBmp As Bitmap = bmpGEN
         bmpGEN = New Bitmap(PIC_Draw1.Width, PIC_Draw1.Height)
-        Dim tempGr As Graphics = Drawing.Graphics.FromImage(bmpGEN)
-        tempGr.Clear(PIC_Draw1.BackColor)
-        DrawWallSectionTemp(Wi, tempGr, W)
+        Using tempGr As Graphics = Drawing.Graphics.FromImage(bmpGEN)
+            tempGr.Clear(PIC_Draw1.BackColor)
+            DrawWallSectionTemp(Wi, tempGr, W)
+        End Using
         PIC_Draw1.Image = bmpGEN
+        If oldBmp IsNot Nothing AndAlso oldBmp IsNot bmpGEN Then oldBmp.Dispose()
         PIC_Draw1.Refresh()
     End Sub
 
