@@ -229,8 +229,8 @@ Partial Public Class FRM_QuickWall
         'Get wall length in case of retaining wall
         Try
             Dim LL As Double
-            ' If the text cannot be converted, the exception is swallowed and the length check is
-            ' skipped.
+            ' If the text cannot be converted, or no section is selected, a warning is shown and the
+            ' dialog stays open.
             LL = CDbl(TXT_Lwall.Text)
 
             If CHK_UseRT.Checked = True Then
@@ -251,7 +251,8 @@ Partial Public Class FRM_QuickWall
             End If
 
         Catch ex As Exception
-
+            MsgBox("Wall length value is not valid.", MsgBoxStyle.OkOnly, MyProgName & ": WARNING")
+            Exit Sub
         End Try
 
         If (IsCalculated = True) Then
@@ -505,6 +506,7 @@ Usec:
 
         MyGr = PIC_Draw1.CreateGraphics
         MyGr.Clear(Me.PIC_Draw1.BackColor)
+        MyGr.Dispose()
 
 
         Me.CBX_Wall.SelectedIndex = Me.CBX_Wall.SelectedIndex
