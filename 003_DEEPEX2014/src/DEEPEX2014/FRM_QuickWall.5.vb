@@ -139,7 +139,7 @@ Partial Public Class FRM_QuickWall
         ErrorProvider1.SetError(sender, "")
         Dim s As String = sender.text
     End Sub
-    Private Sub TXT_DELTA_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles TXT_Wnd.Validating
+    Private Sub TXT_DELTA_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles TXT_Delta.Validating
         'TXT_value This field draw earth thrust 
         Dim mytemp As Double
         Dim MinV As Integer = 100
@@ -326,6 +326,7 @@ Partial Public Class FRM_QuickWall
         xt = CDbl(Me.TXT_Top.Text)
         xb = CDbl(Me.TXT_Bottom.Text)
         length = xt - xb 'Modified wall length 
+        Me.TXT_Lwall.Text = length
         Me.Invalidate()
     End Sub
     Private Sub TXT_BOT_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles TXT_Bottom.Validating
@@ -384,7 +385,7 @@ Partial Public Class FRM_QuickWall
                     Getvalues = getval
                     FORM.Dispose()
                 Else
-                    Dim MyIndex = CBX_Wall.SelectedIndex
+                    Dim MyIndex = n1
                     Dim FORM As FRM_RT_Wall
                     Dim ShowOptions As Boolean = True
                     Dim UsePolyline As Boolean = True
@@ -406,6 +407,7 @@ Partial Public Class FRM_QuickWall
         Dim mygraph As Graphics
         mygraph = Me.PIC_Draw1.CreateGraphics
         mygraph.Clear(Me.PIC_Draw1.BackColor)
+        mygraph.Dispose()
         Try
             ' Each refresh step has its own Try, so a failure in one still lets the section redraw
             ' below run.
@@ -485,6 +487,7 @@ Partial Public Class FRM_QuickWall
         Catch ex As Exception
 
         End Try
+        mypen.Dispose()
 
     End Sub
 End Class
