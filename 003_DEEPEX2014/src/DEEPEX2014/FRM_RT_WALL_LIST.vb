@@ -152,6 +152,7 @@ Public Class FRM_RT_WALL_LIST
 
     Private Sub DrawWallSectionTemp()
 
+        Dim oldBmp As Bitmap = bmpGEN
         bmpGEN = New Bitmap(PIC_Draw1.Width, PIC_Draw1.Height)
 
         Dim g As Graphics = Graphics.FromImage(bmpGEN)
@@ -162,9 +163,10 @@ Public Class FRM_RT_WALL_LIST
         Dim MW = PIC_Draw1.Width
 
         DrawRT_Wall(g, Hh, MW)
-
+        g.Dispose()
 
         PIC_Draw1.Image = bmpGEN
+        If oldBmp IsNot Nothing Then oldBmp.Dispose()
         PIC_Draw1.Refresh()
 
     End Sub
