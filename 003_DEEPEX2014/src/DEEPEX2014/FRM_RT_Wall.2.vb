@@ -93,7 +93,9 @@ Partial Public Class FRM_RT_Wall
 
                 Call Update_RT_REBARS(Project3D.RT_WallSections.Item(nSectionCur))
 
-                Call Set_RT_WallPath(Rtemp, .DesignSections(nDESpar).MyWall(Windex1), Project3D.GeneralInfo, Project3D)
+                If Not Windex1 < 0 Then
+                    Call Set_RT_WallPath(Rtemp, .DesignSections(nDESpar).MyWall(Windex1), Project3D.GeneralInfo, Project3D)
+                End If
 
                 ' A negative incoming index is clamped to 0 before DesignSections is indexed.
                 ' Results below are read from Me.nDES, not from nDESpar.
@@ -219,7 +221,7 @@ Partial Public Class FRM_RT_Wall
 
             Call Copy_RT_Wall(RTSECTION, Rtemp)
 
-            Call Update_RT_REBARS(Project3D.RT_WallSections.Item(nSectionCur))
+            Call Update_RT_REBARS(RTSECTION)
 
             Call Set_RT_WallPath(Rtemp, .DesignSections(0).MyWall(0), Project3D.GeneralInfo, Project3D)
 
