@@ -215,7 +215,7 @@ Partial Public Class FRM_RT_Wall
                     DGR.Item(2, i).Value = Chr(c)
                 End If
 
-                If R.REB(i).Name.StartsWith("£X") Then R.REB(i).Name.Replace("£X", "GB-")
+                If R.REB(i).Name.StartsWith("£X") Then R.RebarSets(i).R.Name = R.REB(i).Name.Replace("£X", "GB-")
                 iType = REB_TYPE.Items.IndexOf(R.REB(i).Name)
                 DGR.Item(3, i).Value = R.REB(i).Name
                 DGR.Item(4, i).Value = R.REB_S(i)
@@ -370,6 +370,7 @@ Partial Public Class FRM_RT_Wall
 
         End Try
 
+        gr.Dispose()
     End Sub
 
     Private Sub GetTempWall()
