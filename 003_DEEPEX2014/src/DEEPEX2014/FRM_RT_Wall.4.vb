@@ -377,7 +377,7 @@ Partial Public Class FRM_RT_Wall
             .ConcSteelIndex = CBX_RebarMat.SelectedIndex
 
             ' Math.Max turns a negative index into 0, the first type.
-            .Type = Math.Max(ListViewType.SelectedIndices(0), 0)
+            .Type = Math.Max(If(ListViewType.SelectedIndices.Count > 0, ListViewType.SelectedIndices(0), 0), 0)
 
             If .Type = RetainingStructureType.USER Then
                 .useUserPTS = True
@@ -391,7 +391,7 @@ Partial Public Class FRM_RT_Wall
             Dim ymax As Double
             Dim ymin As Double
 
-            If .useUserPTS Then
+            If .useUserPTS AndAlso .UserPT.Count > 0 Then
                 ymax = .UserPT(0).Y
                 ymin = .UserPT(0).Y
                 For I = 0 To .UserPT.Count - 1
