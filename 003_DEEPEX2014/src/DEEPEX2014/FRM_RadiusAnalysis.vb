@@ -1,8 +1,8 @@
 Namespace DEEPEX2014
 Public Class FRM_RadiusAnalysis
     ''' <summary>
-    ''' Set when OK is pressed, before the smoothing runs; nothing in this form sets it back to
-    ''' False.
+    ''' Set when OK is pressed, before the smoothing runs, and set back to False when the smoothing
+    ''' fails and the dialog stays open.
     ''' </summary>
     Public Pressed_Ok As Boolean = False
     Public TrainVelocity As Double = 35 'km/h
@@ -72,13 +72,19 @@ Public Class FRM_RadiusAnalysis
     Private Sub BTNOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTNOk.Click
         Pressed_Ok = True
         ' Reads back whatever TextBox2 shows, so a radius typed in User Defined mode is used as
-        ' typed, in the unit shown beside it. Text that does not convert to Double raises an
-        ' InvalidCastException from this assignment.
-        Radius = TextBox2.Text
+        ' typed, in the unit shown beside it. Text with no number leaves Radius at its previous
+        ' value.
+        Dim radiustext As String = getnumbers(TextBox2.Text)
+        If IsNumeric(radiustext) Then
+            Radius = radiustext
+        End If
         CalculateAllAngles()
-        ' On failure the dialog stays open so the inputs can be changed and OK pressed again.
+        ' On failure the dialog stays open so the inputs can be changed and OK pressed again, and
+        ' Pressed_Ok goes back to False until a press succeeds.
         If calculationfailed = False Then
             Me.Close()
+        Else
+            Pressed_Ok = False
         End If
         ' Cleared after every press so a failure is not carried into the next one.
         calculationfailed = False
@@ -118,9 +124,9 @@ Public Class FRM_RadiusAnalysis
         Theummax = Math.Atan(trainvelocityMax ^ 2 / (gravitatonalpullCall * minimumCurveRadiusCalled))
         'radius should be automatically calculated
         Dim notalignmentcanbesmoothed As Boolean = True
-        Dim i As Integer = 1
-        ' i is raised before use, so points 2 to Count − 2 are examined and i + 1 stays in range.
-        ' With fewer than four points nothing is examined and the result is only the first and
+        Dim i As Integer = 0
+        ' i is raised before use, so points 1 to Count − 2 are examined and i + 1 stays in range.
+        ' With fewer than three points nothing is examined and the result is only the first and
         ' last point, which is the same point twice when there is just one.
         While i < subwayaligment.Points.Count - 2
             i += 1
@@ -564,7 +570,7 @@ Public Class FRM_RadiusAnalysis
 
         For ii = 0 To 2
             For jj = 0 To 2
-                If (Math.Abs(datadist2(ii)) + Math.Abs(datadist(ii))) < (Math.Abs(datadist2(jj)) + Math.Abs(datadist(jj))) Then
+                If (Math.Abs(datadist2(ii)) + Math.Abs(datadist(ii))) < (Math.Abs(datadist2(jj)) + Math.Abs(datadist(jj))) AndAlso (d2 = -1 OrElse (Math.Abs(datadist2(ii)) + Math.Abs(datadist(ii))) < (Math.Abs(datadist2(d2)) + Math.Abs(datadist(d2)))) Then
                     d2 = ii
                 End If
             Next
@@ -632,7 +638,7 @@ Public Class FRM_RadiusAnalysis
         Next
 
         SAngledif = mindiffsAngle
-        EAngledif = EAngle
+        EAngledif = mindiffEAngle
         Dim m1, m2 As Double
         ' A sample with the same X as nodeC gives an infinite slope, or NaN when it is the same
         ' point.
@@ -1297,7 +1303,7 @@ Continue4:
                             subwayalignmentB.Points(subwayalignmentB.Points.Count - 3).Point = nodesmoothed1
                             ' The corner stays as the middle point for now; the first pass below
                             ' moves it.
-                            subwayalignmentB.Points(subwayalignmentB.Points.Count - 2).Point = subwayalignmentA.Points(i).Point
+                            subwayalignmentB.Points(subwayalignmentB.Points.Count - 2).Point = subwayalignmentA.Points(i).Point.Clone
                             subwayalignmentB.Points(subwayalignmentB.Points.Count - 1).Point = nodesmoothed2
                             subwayalignmentB.Points(subwayalignmentB.Points.Count - 1).Shape = Geom_Vertex_Shape.Arc_Circle
                             subwayalignmentB.Points(subwayalignmentB.Points.Count - 3).Shape = subwayalignmentA.Points(i).Shape
@@ -1311,7 +1317,7 @@ Continue4:
                             subwayalignmentB.Points.Add(subwayalignmentA.Points(i).Clone)
                         End If
                         Continue For
-                    ElseIf subwayalignmentA.Points(i).Shape = 1 And subwayalignmentA.Points(i + 1).Shape = 0 Then
+                    ElseIf subwayalignmentA.Points(i).Shape = 1 And subwayalignmentA.Points(i + 1).Shape = 0 And i > 1 Then
                         ' If there is a boolean try to smooth the boolean
 
 
@@ -1839,9 +1845,9 @@ Continue4:
         Return MinimumCurveRadiusCalled2
     End Function
     Private Sub CalculateRadius()
-        ' All four boxes must be non-empty. A box holding text with no digits still passes this
-        ' test, and getnumbers then returns an empty string for it.
-        If TextBox1.Text <> "" And TextBox5.Text <> "" And TextBox6.Text <> "" And TextBox7.Text <> "" Then
+        ' All four boxes must be non-empty and still hold a number once getnumbers has filtered
+        ' them; otherwise nothing is recomputed.
+        If TextBox1.Text <> "" And TextBox5.Text <> "" And TextBox6.Text <> "" And TextBox7.Text <> "" And IsNumeric(getnumbers(TextBox1.Text)) And IsNumeric(getnumbers(TextBox5.Text)) And IsNumeric(getnumbers(TextBox6.Text)) And IsNumeric(getnumbers(TextBox7.Text)) Then
             Dim TrainMaxVelocity As Double = getnumbers(TextBox1.Text)
             Dim TrainGauge As Double = getnumbers(TextBox5.Text)
             Dim TrainCant As Double = getnumbers(TextBox6.Text)
@@ -1907,7 +1913,7 @@ Continue4:
                         Gauge = 84.25196850393701 'ru wide
                         TextBox5.Text = 84.25196850393701
                     Case 4
-                        Gauge = 12700 'little
+                        Gauge = 19.68503937007874 'little
                         TextBox5.Text = 19.68503937007874
                 End Select
             Case 2
