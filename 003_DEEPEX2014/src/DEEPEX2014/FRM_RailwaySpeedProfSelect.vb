@@ -66,6 +66,7 @@ Public Class FRM_RailwaySpeedProfSelect
                 If F.GetVals Then
                     DGV.Item(0, e.RowIndex).Value = L.Name
                 End If
+                F.Dispose()
         End Select
     End Sub
 
