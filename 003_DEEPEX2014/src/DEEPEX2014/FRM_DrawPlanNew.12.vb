@@ -545,6 +545,7 @@ WOUT:
             ' UseCustomL makes the add use Luser. The angles and the flag are cleared right after
             ' so the next support does not reuse them.
             tempStrut3D.UseCustomL = True
+            MyBackUp.BackUpProject(P3, 34, Nothing)
             tempStrut3D.Add_NewStrut3D(P3.Struts3D, ACurrentStages, AmaxStages, Project3D)
             tempStrut3D.AngleXY = 0
             tempStrut3D.AngleZ = 0
@@ -554,7 +555,6 @@ WOUT:
             DeepCommandManager.ResetAllCommand()
 
             tempStrut3D.GENERALTYPE = Strut3D_Raker
-            MyBackUp.BackUpProject(P3, 34, Nothing)
 
             Dim FRM_3DStruts As New FRM_3DStruts(AmaxStruts3D, P3.Struts3D, P3)
 
