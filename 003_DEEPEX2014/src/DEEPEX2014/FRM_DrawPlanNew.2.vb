@@ -376,6 +376,7 @@ Partial Public Class FRM_DrawPlanNew
                 Dim penstyle1 As Pen
                 penstyle1 = New Pen(Color.Red, 3)
                 DesignSection.DrawSectionsOnPlan(G, myG, penstyle1, MyXo, MyYo, Project3D.DesignSections)
+                penstyle1.Dispose()
                 DrawSelectedPaths_plan(G, Color.Cyan, Project3D)
             Catch ex As Exception
 
