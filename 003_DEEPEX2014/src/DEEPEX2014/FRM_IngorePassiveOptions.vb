@@ -57,8 +57,8 @@ Public Class FRM_IngorePassiveOptions
             ' A negative wall index shows wall 0's current values.
             If MyWallIndex <= 0 Then
                 UpdateMyFRM(DS.Staging(0).S(MyN))
-            ElseIf MyWallIndex = 1 Then
-                UpdateMyFRM(DS.Staging(1).S(MyN))
+            Else
+                UpdateMyFRM(DS.Staging(MyWallIndex).S(MyN))
             End If
         End If
     End Sub
