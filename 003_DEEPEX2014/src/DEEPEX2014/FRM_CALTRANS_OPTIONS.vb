@@ -54,7 +54,8 @@ Public Class FRM_CALTRANS_OPTIONS
         End Try
     End Sub
     ''' <summary>
-    ''' Wall indices above 1 load nothing, so the controls keep their designer defaults.
+    ''' A wall index of 1 or more loads that wall's staging, the one GetForm writes; 0 or a
+    ''' negative index loads the left wall.
     ''' </summary>
     Private Sub UpdateMyFRM(ByRef DS As DesignSection, ByRef MyN As Integer, ByRef MyWallIndex As Integer)
         If Not DS.UseRightWall Then
@@ -63,8 +64,8 @@ Public Class FRM_CALTRANS_OPTIONS
             'For right walls
             If MyWallIndex <= 0 Then
                 Call UpdateMyFRM(DS.Staging(0).S(MyN))
-            ElseIf MyWallIndex = 1 Then
-                Call UpdateMyFRM(DS.Staging(1).S(MyN))
+            Else
+                Call UpdateMyFRM(DS.Staging(MyWallIndex).S(MyN))
             End If
         End If
     End Sub
