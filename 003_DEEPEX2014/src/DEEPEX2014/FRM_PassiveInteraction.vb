@@ -63,14 +63,11 @@ Public Class FRM_PassiveInteraction
         If DS.UseRightWall = False Then
             UpdateMyFRM(DS.Staging(0).S(MyN))
         Else
-            ' Only wall indices 0 or below and 1 are loaded. Any other index leaves the controls
-            ' at their designer defaults.
+            ' A positive wall index loads that wall's staging. OK still writes to every wall.
             If MyWallIndex <= 0 Then
                 UpdateMyFRM(DS.Staging(0).S(MyN))
             Else
-                If MyWallIndex = 1 Then
-                    UpdateMyFRM(DS.Staging(1).S(MyN))
-                End If
+                UpdateMyFRM(DS.Staging(MyWallIndex).S(MyN))
             End If
         End If
     End Sub
