@@ -26,8 +26,8 @@ Public Class FRM_EAB_METHODS
             Select Case Windex
                 Case 0      'Wand 1 leer
                     UpdateFRM(.DesignSections(nDES).Staging(0).S(iST))
-                Case 1      'Wand 2 leer
-                    UpdateFRM(.DesignSections(nDES).Staging(1).S(iST))
+                Case Is >= 1      'Wand 2 leer
+                    UpdateFRM(.DesignSections(nDES).Staging(Windex).S(iST))
                 Case Else   'alle Waende
                     UpdateFRM(.DesignSections(nDES).Staging(0).S(iST))
             End Select
