@@ -251,6 +251,7 @@ Partial Public Class FRM_DrawPlanNew
                 Dim P As New Pen(Drawing.Color.Red, 2)
                 P.DashStyle = System.Drawing.Drawing2D.DashStyle.Dash
                 tempLINE.Draw(g, MyXo, MyYo, MyG, P)
+                P.Dispose()
             End If
         ElseIf DeepCommandManager.IsActive("PushAddStrut3D") Or DeepCommandManager.IsActive("PushAddRaker3D") Or DeepCommandManager.IsActive("PushAddStrut") Or DeepCommandManager.IsActive("PushDrawStrutSplayConfig") Then
             If ClickIs = 1 Then
@@ -274,6 +275,7 @@ Partial Public Class FRM_DrawPlanNew
                 Dim P As New Pen(Drawing.Color.Red, 2)
                 P.DashStyle = System.Drawing.Drawing2D.DashStyle.Dash
                 tempLINE.Draw(g, MyXo, MyYo, MyG, P)
+                P.Dispose()
             End If
         ElseIf DeepCommandManager.IsActive("PushMoveDesignSection") Then
             ' Only a design section selection, with a valid index, gets a move preview.
@@ -285,6 +287,7 @@ Partial Public Class FRM_DrawPlanNew
                     ' point stays where the move started.
                     tempLINE.PT(1) = New Dpoint With {.X = Xcur, .Y = Ycur}
                     tempLINE.Draw(g, MyXo, MyYo, MyG, P)
+                    P.Dispose()
                 End If
             End If
         ElseIf DeepCommandManager.IsActive("PushDrawSubwayAllignment") Or DeepCommandManager.IsActive("PushDrawUtilityAllignment") Then
@@ -311,6 +314,7 @@ Partial Public Class FRM_DrawPlanNew
 
                     P.DashStyle = System.Drawing.Drawing2D.DashStyle.Dash
                     TempSubwayLine.Draw(g, MyG, P, selectedpoint, MyXo, MyYo)
+                    P.Dispose()
                 Catch ex As Exception
                 End Try
                 ' The cursor point was appended only for this preview. It is removed outside the
@@ -343,6 +347,7 @@ Partial Public Class FRM_DrawPlanNew
                     Dim P As New Pen(Drawing.Color.Red, 2)
                     P.DashStyle = System.Drawing.Drawing2D.DashStyle.Dash
                     tempLINE.Draw(g, MyXo, MyYo, MyG, P)
+                    P.Dispose()
                 End If
             End If
         End If
