@@ -443,12 +443,12 @@ Partial Friend Class FRM_Footing
     End Sub
 
     ''' <summary>
-    ''' This runs after the grid has removed the row. The list entry at the current row index is
-    ''' removed, and errors are swallowed.
+    ''' This runs before the grid drops the row, so the list entry at the deleted row is removed
+    ''' first. Errors are swallowed and leave the list as it was.
     ''' </summary>
-    Private Sub DVG_LINEARLOADS_UserDeletingRow(sender As Object, e As DataGridViewRowEventArgs) Handles DGV_LinearLoads.UserDeletedRow
+    Private Sub DVG_LINEARLOADS_UserDeletingRow(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DGV_LinearLoads.UserDeletingRow
         Try
-            Dim iRow As Integer = DGV_LinearLoads.CurrentRow.Index
+            Dim iRow As Integer = e.Row.Index
             tempFT.MyLinearLoads.RemoveAt(iRow)
         Catch ex As Exception
 
@@ -501,57 +501,58 @@ Partial Friend Class FRM_Footing
                 DGV_PILES.Rows.RemoveAt(i)
                 tempFT.Piles.RemoveAt(i)
             Next
-            Dim fs As New System.IO.StreamReader(Fopen.FileName)
-            ' The first line is read and its fields are never used, so it acts as a header line.
-            Dim Str2() As String = fs.ReadLine.Split(New String() {" ", " "}, StringSplitOptions.RemoveEmptyEntries)
-            Do While Not fs.EndOfStream
-                ' Fields are separated by any run of spaces or tabs. CDbl later parses numbers
-                ' using the current culture.
-                Str2 = fs.ReadLine.Split(New String() {" ", " ", ControlChars.Tab}, StringSplitOptions.RemoveEmptyEntries)
-                ' Three fields give the name, x and y. The pile keeps the default length and
-                ' sections from AddPile.
-                If Str2.GetUpperBound(0) = 2 Then
-                    tempFT.AddPile(Project3D)
-                    tempFT.Piles.Last.MyPile.MyPile.Name = Str2(0)
-                    Dim x As Double = CDbl(Str2(1))
-                    Dim y As Double = CDbl(Str2(2))
-                    tempFT.Piles.Last.localX = x
-                    tempFT.Piles.Last.localY = y
-                    DGV_PILES.Rows.Add()
-                    Dim icol As Integer = tempFT.Piles.Count - 1
-                    UpdatePileGridRow(tempFT.Piles(icol), DGV_PILES, icol)
-                    PAN_LAT_FORCE.Visible = True
-                    CHK_PilesAreFixed.Visible = True
+            Using fs As New System.IO.StreamReader(Fopen.FileName)
+                ' The first line is read and its fields are never used, so it acts as a header line.
+                Dim Str2() As String = fs.ReadLine.Split(New String() {" ", " "}, StringSplitOptions.RemoveEmptyEntries)
+                Do While Not fs.EndOfStream
+                    ' Fields are separated by any run of spaces or tabs. CDbl later parses numbers
+                    ' using the current culture.
+                    Str2 = fs.ReadLine.Split(New String() {" ", " ", ControlChars.Tab}, StringSplitOptions.RemoveEmptyEntries)
+                    ' Three fields give the name, x and y. The pile keeps the default length and
+                    ' sections from AddPile.
+                    If Str2.GetUpperBound(0) = 2 Then
+                        tempFT.AddPile(Project3D)
+                        tempFT.Piles.Last.MyPile.MyPile.Name = Str2(0)
+                        Dim x As Double = CDbl(Str2(1))
+                        Dim y As Double = CDbl(Str2(2))
+                        tempFT.Piles.Last.localX = x
+                        tempFT.Piles.Last.localY = y
+                        DGV_PILES.Rows.Add()
+                        Dim icol As Integer = tempFT.Piles.Count - 1
+                        UpdatePileGridRow(tempFT.Piles(icol), DGV_PILES, icol)
+                        PAN_LAT_FORCE.Visible = True
+                        CHK_PilesAreFixed.Visible = True
 
-                ElseIf Str2.GetUpperBound(0) = 4 Then
-                    tempFT.AddPile(Project3D)
-                    tempFT.Piles.Last.MyPile.MyPile.Name = Str2(0)
-                    Dim x As Double = CDbl(Str2(1))
-                    Dim y As Double = CDbl(Str2(2))
-                    tempFT.Piles.Last.localX = x
-                    tempFT.Piles.Last.localY = y
-                    tempFT.Piles.Last.MyPile.MyPile.Li.Clear()
-                    ' The section number becomes 0-based and is capped at the last non-helical
-                    ' section. For example, 3 with two sections gives index 1.
-                    tempFT.Piles.Last.MyPile.MyPile.Li.Add(New Lsection(Str2(3), CInt(Math.Min(Convert.ToInt32((Str2(4))) - 1, Project3D.NonHelicalSections.Count - 1))))
-                    ' The imported length is split 10% free and 90% fixed. For example, 20 gives
-                    ' Lfree 2 and Lfix 18.
-                    tempFT.Piles.Last.MyPile.MyPile.Lfree = 0.1 * CDbl(Str2(3))
-                    tempFT.Piles.Last.MyPile.MyPile.Lfix = 0.9 * CDbl(Str2(3))
-                    DGV_PILES.Rows.Add()
-                    Dim icol As Integer = tempFT.Piles.Count - 1
-                    UpdatePileGridRow(tempFT.Piles(icol), DGV_PILES, icol)
-                    PAN_LAT_FORCE.Visible = True
-                    CHK_PilesAreFixed.Visible = True
-                ElseIf Str2.GetUpperBound(0) = 0 Then
-                    Continue Do
-                Else
-                    ' Import stops here, and any piles already read stay in the footing and the
-                    ' grid.
-                    MsgBox("wrong dimensions of import table!", MsgBoxStyle.Exclamation)
-                    Exit Sub
-                End If
-            Loop
+                    ElseIf Str2.GetUpperBound(0) = 4 Then
+                        tempFT.AddPile(Project3D)
+                        tempFT.Piles.Last.MyPile.MyPile.Name = Str2(0)
+                        Dim x As Double = CDbl(Str2(1))
+                        Dim y As Double = CDbl(Str2(2))
+                        tempFT.Piles.Last.localX = x
+                        tempFT.Piles.Last.localY = y
+                        tempFT.Piles.Last.MyPile.MyPile.Li.Clear()
+                        ' The section number becomes 0-based and is capped at the last non-helical
+                        ' section. For example, 3 with two sections gives index 1.
+                        tempFT.Piles.Last.MyPile.MyPile.Li.Add(New Lsection(Str2(3), CInt(Math.Min(Convert.ToInt32((Str2(4))) - 1, Project3D.NonHelicalSections.Count - 1))))
+                        ' The imported length is split 10% free and 90% fixed. For example, 20 gives
+                        ' Lfree 2 and Lfix 18.
+                        tempFT.Piles.Last.MyPile.MyPile.Lfree = 0.1 * CDbl(Str2(3))
+                        tempFT.Piles.Last.MyPile.MyPile.Lfix = 0.9 * CDbl(Str2(3))
+                        DGV_PILES.Rows.Add()
+                        Dim icol As Integer = tempFT.Piles.Count - 1
+                        UpdatePileGridRow(tempFT.Piles(icol), DGV_PILES, icol)
+                        PAN_LAT_FORCE.Visible = True
+                        CHK_PilesAreFixed.Visible = True
+                    ElseIf Str2.GetUpperBound(0) <= 0 Then
+                        Continue Do
+                    Else
+                        ' Import stops here, and any piles already read stay in the footing and the
+                        ' grid.
+                        MsgBox("wrong dimensions of import table!", MsgBoxStyle.Exclamation)
+                        Exit Sub
+                    End If
+                Loop
+            End Using
         End If
     End Sub
 
