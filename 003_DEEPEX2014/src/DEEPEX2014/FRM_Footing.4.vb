@@ -21,6 +21,7 @@ Partial Class FRM_Footing
         Next
 
         L = New System.IO.StreamReader(myOpenFileDialog.FileName)
+        Using L
         ' The first line is read and split but never used as a load, so the file's first row is
         ' always skipped.
         lineando = L.ReadLine
@@ -56,6 +57,7 @@ Partial Class FRM_Footing
                 Exit Sub
             End If
         End While
+        End Using
 
     End Sub
 
@@ -88,8 +90,9 @@ Partial Class FRM_Footing
                     ' Column 1 opens the spring editor for the current stage. On return, the name
                     ' cell is refreshed because the dialog may have renamed the spring. Exceptions
                     ' are ignored, and in that case the grid row is left unchanged.
-                    Dim F As New FRM_slabspring(tempFT.RestrainSlabSprings(i), iSTAGE)
-                    F.ShowDialog()
+                    Using F As New FRM_slabspring(tempFT.RestrainSlabSprings(i), iSTAGE)
+                        F.ShowDialog()
+                    End Using
                     DGV_slabsprings(0, i).Value = tempFT.RestrainSlabSprings(i).name
                 Catch ex As Exception
 
