@@ -30,7 +30,7 @@ Partial Class FRM_Footing
             lineando = L.ReadLine
             iline = lineando.Split(New String() {" ", " ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
             ' Upper bound 7 means eight fields: name, X, Y, FX, FY, FZ, Mxx, Myy. A line with a
-            ' single field is skipped. Any other field count stops the import, and groups added
+            ' single field or none is skipped. Any other field count stops the import, and groups added
             ' before it stay.
             If iline.GetUpperBound(0) = 7 Then
                 tempFT.AddLoadGroup()
@@ -52,7 +52,7 @@ Partial Class FRM_Footing
                 DGV_LoadGroups.Rows.Add()
                 Dim ii As Integer = tempFT.MyLoads.Count - 1
                 UpdateLoadGroupGridRow(tempFT.MyLoads(ii), DGV_LoadGroups, ii)
-            ElseIf iline.GetUpperBound(0) <> 0 Then
+            ElseIf iline.GetUpperBound(0) > 0 Then
                 MsgBox("wrong dimensions of import table!", MsgBoxStyle.Exclamation)
                 Exit Sub
             End If
