@@ -22,41 +22,41 @@ Partial Class FRM_Footing
 
         L = New System.IO.StreamReader(myOpenFileDialog.FileName)
         Using L
-        ' The first line is read and split but never used as a load, so the file's first row is
-        ' always skipped.
-        lineando = L.ReadLine
-        iline = lineando.Split(New String() {" ", " "}, StringSplitOptions.RemoveEmptyEntries)
-        While (L.EndOfStream = False)
+            ' The first line is read and split but never used as a load, so the file's first row is
+            ' always skipped.
             lineando = L.ReadLine
-            iline = lineando.Split(New String() {" ", " ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
-            ' Upper bound 7 means eight fields: name, X, Y, FX, FY, FZ, Mxx, Myy. A line with a
-            ' single field or none is skipped. Any other field count stops the import, and groups added
-            ' before it stay.
-            If iline.GetUpperBound(0) = 7 Then
-                tempFT.AddLoadGroup()
-                tempFT.MyLoads.Last.Name = iline(0)
-                tempFT.MyLoads.Last.X = CDbl(iline(1))
-                tempFT.MyLoads.Last.Y = CDbl(iline(2))
-                nLoad = nSTAGESTOTAL
-                tempFT.MyLoads.Last.AddLoad(nLoad)
-                ' The range is inclusive, so nLoad + 1 values are filled. For example, with
-                ' nSTAGESTOTAL = 3, stages 0 to 3 all get the same five values from the line.
-                For i = 0 To nLoad
-                    tempFT.MyLoads.Last.MyLoads(0).VAL(i).FX = CDbl(iline(3))
-                    tempFT.MyLoads.Last.MyLoads(0).VAL(i).FY = CDbl(iline(4))
-                    tempFT.MyLoads.Last.MyLoads(0).VAL(i).FZ = CDbl(iline(5))
-                    tempFT.MyLoads.Last.MyLoads(0).VAL(i).Mxx = CDbl(iline(6))
-                    tempFT.MyLoads.Last.MyLoads(0).VAL(i).Myy = CDbl(iline(7))
-                Next
-                ' The row must exist before UpdateLoadGroupGridRow writes into row index ii.
-                DGV_LoadGroups.Rows.Add()
-                Dim ii As Integer = tempFT.MyLoads.Count - 1
-                UpdateLoadGroupGridRow(tempFT.MyLoads(ii), DGV_LoadGroups, ii)
-            ElseIf iline.GetUpperBound(0) > 0 Then
-                MsgBox("wrong dimensions of import table!", MsgBoxStyle.Exclamation)
-                Exit Sub
-            End If
-        End While
+            iline = lineando.Split(New String() {" ", " "}, StringSplitOptions.RemoveEmptyEntries)
+            While (L.EndOfStream = False)
+                lineando = L.ReadLine
+                iline = lineando.Split(New String() {" ", " ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
+                ' Upper bound 7 means eight fields: name, X, Y, FX, FY, FZ, Mxx, Myy. A line with a
+                ' single field or none is skipped. Any other field count stops the import, and groups added
+                ' before it stay.
+                If iline.GetUpperBound(0) = 7 Then
+                    tempFT.AddLoadGroup()
+                    tempFT.MyLoads.Last.Name = iline(0)
+                    tempFT.MyLoads.Last.X = CDbl(iline(1))
+                    tempFT.MyLoads.Last.Y = CDbl(iline(2))
+                    nLoad = nSTAGESTOTAL
+                    tempFT.MyLoads.Last.AddLoad(nLoad)
+                    ' The range is inclusive, so nLoad + 1 values are filled. For example, with
+                    ' nSTAGESTOTAL = 3, stages 0 to 3 all get the same five values from the line.
+                    For i = 0 To nLoad
+                        tempFT.MyLoads.Last.MyLoads(0).VAL(i).FX = CDbl(iline(3))
+                        tempFT.MyLoads.Last.MyLoads(0).VAL(i).FY = CDbl(iline(4))
+                        tempFT.MyLoads.Last.MyLoads(0).VAL(i).FZ = CDbl(iline(5))
+                        tempFT.MyLoads.Last.MyLoads(0).VAL(i).Mxx = CDbl(iline(6))
+                        tempFT.MyLoads.Last.MyLoads(0).VAL(i).Myy = CDbl(iline(7))
+                    Next
+                    ' The row must exist before UpdateLoadGroupGridRow writes into row index ii.
+                    DGV_LoadGroups.Rows.Add()
+                    Dim ii As Integer = tempFT.MyLoads.Count - 1
+                    UpdateLoadGroupGridRow(tempFT.MyLoads(ii), DGV_LoadGroups, ii)
+                ElseIf iline.GetUpperBound(0) > 0 Then
+                    MsgBox("wrong dimensions of import table!", MsgBoxStyle.Exclamation)
+                    Exit Sub
+                End If
+            End While
         End Using
 
     End Sub
@@ -114,11 +114,11 @@ Partial Class FRM_Footing
 
     End Sub
 
-    Private Sub DVG_slabspring_UserDeletingRow(sender As Object, e As DataGridViewRowEventArgs) Handles DGV_slabsprings.UserDeletedRow
+    Private Sub DVG_slabspring_UserDeletingRow(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DGV_slabsprings.UserDeletingRow
         Try
-            ' Removes the spring at the grid's current row index so the list keeps matching the
+            ' Removes the spring at the row being deleted so the list keeps matching the
             ' grid. Any exception is ignored, and the list is then left unchanged.
-            Dim i As Integer = DGV_slabsprings.CurrentRow.Index
+            Dim i As Integer = e.Row.Index
             tempFT.RestrainSlabSprings.RemoveAt(i)
         Catch ex As Exception
 
