@@ -51,7 +51,7 @@ Public Class Mends96CTests
 
     <Fact>
     Public Sub EmbankmentStoneColumnSpacingIsKeptOnOk()
-        ' the user changes only the stone column spacing to 5 (it stayed at the template's 8)
+        ' the user changes only the stone column spacing to 5 (it stayed as the template had it)
         Dim args As Object() = {New MOD_EmbankmentTemplate.EmbankmentTemplate, True}
         FormHandlersTests.OpenDialog("FRM_EmbankmentTemplate",
             Sub(f)
