@@ -293,9 +293,7 @@ Public Class FRM_Geotextiles
         End If
     End Sub
     ''' <summary>
-    ''' Empty and non-numeric text are rejected. The sign test uses CLng, so "-0.4" rounds to 0 and
-    ''' passes, and zero is accepted. A value outside the Long range throws an OverflowException,
-    ''' whose message is shown like the others.
+    ''' Empty, non-numeric and negative text are rejected; zero is accepted.
     ''' </summary>
     Private Sub ValidatePositiveNumber(sender As Object)
         If sender.Text.Length = 0 Then
@@ -307,7 +305,7 @@ Public Class FRM_Geotextiles
             Throw New Exception("Enter a numeric value")
         End If
         If isNum Then
-            Dim sval As Long = CLng(sender.Text)
+            Dim sval As Double = CDbl(sender.Text)
             If sval < 0 Then
                 Throw New Exception("Enter a positive value")
             End If
