@@ -53,4 +53,23 @@ Public Class Mends96DTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub TypingANumberInTheElasticityTimeCellKeepsTheStoredTime()
+        ' a material with the typical time frame; the user types 100 into the time of the 10 h point
+        Dim mat As New MOD_HDPE_MATERIALS.HDPE_Material
+        mat.NAME = "MAT1"
+        mat.ET = MOD_HDPE_MATERIALS.ElasticityVsTime.GenereteTypicalTimeFrame(1000)
+        Dim T10 As Date = mat.ET(1).T
+        Dim kept As Date
+        FormHandlersTests.OpenDialog("FRM_HDPE_Materials",
+            Sub(f)
+                Dim D = CType(FormHandlersTests.M(f, "DGV_E"), DataGridView)
+                D(0, 1).Value = "100"
+                GetType(FRM_HDPE_Materials).GetMethod("DGV_ET_CellValidated", BF).Invoke(f, {D, New DataGridViewCellEventArgs(0, 1)})
+                kept = FormHandlersTests.M(f, "L")(0).ET(1).T
+            End Sub, New List(Of MOD_HDPE_MATERIALS.HDPE_Material) From {mat})
+        ' the time was reset to the default date, 10 hours before the point's own
+        Assert.Equal(T10, kept)
+    End Sub
+
 End Class
