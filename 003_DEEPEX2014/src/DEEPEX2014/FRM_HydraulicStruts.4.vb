@@ -34,8 +34,8 @@ Partial Public Class FRM_HydraulicStruts
                 Dim OldValue As Double = Project3D.Struts(Index).BM.Syy
                 Dim NewValue As Double = sender.text
                 If OldValue <> NewValue Then
-                    ' PROJ_SUpdate is a new local here and is never assigned, so it stays False.
-                    ' Any changed value is therefore cancelled, and focus stays in the box.
+                    ' Declining the prompt cancels the change, and focus stays in the box.
+                    PROJ_SUpdate = MSG_ResetCalculation()
                     If Not PROJ_SUpdate Then
                         e.Cancel = True
                         Exit Sub
@@ -71,6 +71,7 @@ Partial Public Class FRM_HydraulicStruts
                 Dim OldValue As Double = Project3D.Struts(Index).BM.tf
                 Dim NewValue As Double = sender.text
                 If OldValue <> NewValue Then
+                    PROJ_SUpdate = MSG_ResetCalculation()
                     If Not PROJ_SUpdate Then
                         e.Cancel = True
                         Exit Sub
@@ -118,6 +119,7 @@ Partial Public Class FRM_HydraulicStruts
 
                 Dim NewValue As Double = sender.text
                 If OldValue <> NewValue Then
+                    PROJ_SUpdate = MSG_ResetCalculation()
                     If Not PROJ_SUpdate Then
                         e.Cancel = True
                         Exit Sub
@@ -168,6 +170,7 @@ Partial Public Class FRM_HydraulicStruts
                 Dim OldValue As Double = Project3D.Struts(Index).BM.Zxx
                 Dim NewValue As Double = sender.text
                 If OldValue <> NewValue Then
+                    PROJ_SUpdate = MSG_ResetCalculation()
                     If Not PROJ_SUpdate Then
                         e.Cancel = True
                         Exit Sub
@@ -201,6 +204,7 @@ Partial Public Class FRM_HydraulicStruts
                 Dim OldValue As Double = Project3D.Struts(Index).BM.Zyy
                 Dim NewValue As Double = sender.text
                 If OldValue <> NewValue Then
+                    PROJ_SUpdate = MSG_ResetCalculation()
                     If Not PROJ_SUpdate Then
                         e.Cancel = True
                         Exit Sub
@@ -227,6 +231,7 @@ Partial Public Class FRM_HydraulicStruts
                 Dim OldValue As Double = Project3D.Struts(Index).BM.J
                 Dim NewValue As Double = sender.text
                 If OldValue <> NewValue Then
+                    PROJ_SUpdate = MSG_ResetCalculation()
                     If Not PROJ_SUpdate Then
                         e.Cancel = True
                         Exit Sub
@@ -259,6 +264,7 @@ Partial Public Class FRM_HydraulicStruts
                 Dim OldValue As Double = Project3D.Struts(Index).BM.W
                 Dim NewValue As Double = sender.text
                 If OldValue <> NewValue Then
+                    PROJ_SUpdate = MSG_ResetCalculation()
                     If Not PROJ_SUpdate Then
                         e.Cancel = True
                         Exit Sub
