@@ -477,6 +477,7 @@ Public Class FRM_InclinometerMomentData
             Mod_Math.AddValToListValues(o.dx, DEL)
             updateFrmData(o, DGV, DS1.ProjectInfo)
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
