@@ -376,7 +376,7 @@ Partial Public Class FRM_linings
             ' Removes everything from the character before "(" through ")". For example, "PM 100X5
             ' (A)" loses " (A)".
             Dim Diff = i2 - i1 + 2
-            BeamDesignation = BeamDesignation.Remove(i1 - 1, Diff)
+            If i1 > 0 AndAlso i2 > i1 Then BeamDesignation = BeamDesignation.Remove(i1 - 1, Diff)
         End If
         Dim CoreBeam As New SteelBeam
         Dim CoreName = ""
