@@ -246,7 +246,7 @@ Partial Class FRM_Tiebacks
             ' Deletes from the character before "(" through ")", so "PM 114.3(X)X6" becomes "PM
             ' 114.3X6". Only the first pair is removed.
             flen = i2 - i1 + 2
-            Des = Des.Remove(i1 - 1, flen)
+            If i1 > 0 AndAlso i2 > i1 Then Des = Des.Remove(i1 - 1, flen)
         End If
         If StrComp(TEST, "PM", vbTextCompare) = 0 Or Des.StartsWith("CHS") Then
             Cnt = 2
