@@ -63,7 +63,7 @@ Partial Public Class FRM_Struts
             from4 = MyStr1.IndexOf("(")
             from5 = MyStr1.IndexOf(")")
             to1 = from5 - from4 + 2
-            MyStr1 = MyStr1.Remove(from4 - 1, to1)
+            If from4 > 0 AndAlso from5 > from4 Then MyStr1 = MyStr1.Remove(from4 - 1, to1)
         End If
 
         ' The prefix length sets where the diameter starts: PM 2, CHS 3, Ø 1, GB-SSP 6. The
