@@ -41,7 +41,7 @@ Partial Public Class FRM_Wall
             Dim NumberOfCharactersInThisString = nStopTemp - nStartTemp + 2
             ' Removes everything from the character before "(" through ")". Example: "PM324X9.5
             ' (FILLED)" becomes "PM324X9.5" followed by the line break.
-            Section = Section.Remove(nStartTemp - 1, NumberOfCharactersInThisString)
+            If nStartTemp > 0 AndAlso nStopTemp > nStartTemp Then Section = Section.Remove(nStartTemp - 1, NumberOfCharactersInThisString)
             nStop = Section.Length
         End If
         SB1 = New SteelBeam
