@@ -87,7 +87,7 @@ Public Class FRM_LinearLoading
 
         L.isDynamicExcitation = CHBX_isdynamic.Checked
         ' The multiplier id is only written for dynamic loads. Otherwise the previous id is kept.
-        If L.isDynamicExcitation Then
+        If L.isDynamicExcitation AndAlso CBX_dynamicMultipliers.SelectedIndex > -1 Then
             L.excitationMultiplierId = CBX_dynamicMultipliers.SelectedIndex
         End If
     End Sub
