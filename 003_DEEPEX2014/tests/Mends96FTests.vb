@@ -36,8 +36,10 @@ Public Class Mends96FTests
     <Fact>
     Public Sub LineLoadValueThatIsNotANumberIsRefusedOnOk()
         Dim start As New FormHandlersTests()
-        Dim L As New MOD_LineLoading.LinearLoad With {.Name = "L", .IsSameAllStages = True}
-        L.Load.Add(New MOD_LineLoading.StageLinearLoadParameters With {.q1 = 3.0, .q2 = 3.0})
+        ' a new line load holds one stage, the same on all stages
+        Dim L As New MOD_LineLoading.LinearLoad With {.Name = "L"}
+        L.Load(0).q1 = 3.0
+        L.Load(0).q2 = 3.0
         Dim args As Object() = {L, 0, True, True}
         ' same load on all stages, "abc" typed, OK: the dialog stays open and the load keeps 3
         ' (it closed, and the value converted after it threw out of the constructor)
