@@ -2,7 +2,8 @@ Imports DEEPEX2014
 
 ''' <summary>
 ''' Mends of issue 96, group f, on the opened dialogs: a point load group's per-stage Mz and its OK
-''' with no loads, and a line load's OK with a load value that is not a number.
+''' with no loads, a line load's OK with a load value that is not a number, and the layer
+''' lines of a wall-top shift of all sections.
 ''' </summary>
 Public Class Mends96FTests
 
@@ -50,5 +51,39 @@ Public Class Mends96FTests
                 Assert.True(CType(f, Form).Visible)
             End Sub, args)
         Assert.Equal(3.0, CType(args(0), MOD_LineLoading.LinearLoad).Load(0).q1)
+    End Sub
+
+    <Fact>
+    Public Sub WallTopShiftOfAllSectionsMovesTheLayerLinesOnce()
+        Dim start As New FormHandlersTests()
+        Dim DS = MOD_3D_Project.Project3D.DesignSections(0)
+        Dim S As New ModBorings.SurfaceLine
+        S.GenerateFromXYvalues({0.0, 10.0}, {-3.0, -3.0}, False, 0, 0)
+        DS.LayerLines.Add(S)
+        Dim top As Double = DS.Staging(0).MyWall.Top
+        ' answers OK to the readjustment the shift asks
+        Dim tm As New Timer With {.Interval = 200}
+        AddHandler tm.Tick, Sub()
+                                For Each box In Application.OpenForms.Cast(Of Form).ToList
+                                    If box.GetType.Assembly Is GetType(FRM_LEVEL).Assembly OrElse Not box.Visible Then Continue For
+                                    For Each b In box.Controls.OfType(Of Button)
+                                        If b.Text.Replace("&", "") = "OK" Then b.PerformClick() : Return
+                                    Next
+                                Next
+                            End Sub
+        ' the wall top raised by 2 for all sections: the layer line goes from -3 to -1 (it went
+        ' to +1, moved by the shift and again after it)
+        Using f = Mends88ETests.Build(Of FRM_LEVEL)()
+            f.GetType.GetField("MySide", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(f, 2)
+            FormHandlersTests.M(f, "TXT_EL").Text = CStr(top + 2)
+            tm.Start()
+            Try
+                f.GetLEVELValues(-1)
+            Finally
+                tm.Dispose()
+            End Try
+        End Using
+        Assert.Equal(-1.0, S.PT(0).Y, 6)
+        Assert.Equal(-1.0, S.PT(1).Y, 6)
     End Sub
 End Class
