@@ -214,9 +214,9 @@ Public Class FRM_NodesVAR
     If Not InitADD Then
 
       Try
-        R = MyCellY
+        R = e.RowIndex
         N = NDS_VAR.Count - 1
-        ' The node removed is the one at MyCellY, the last current row, and iOriginalV is kept in
+        ' The node removed is the one at the removed row's index, and iOriginalV is kept in
         ' step.
         NDS_VAR.RemoveAt(R)
         If R = N Then
@@ -300,16 +300,16 @@ Public Class FRM_NodesVAR
       Catch ex As Exception
 
       End Try
-      Try
-        For I = 0 To nND
+      For I = 0 To nND
+        Try
           If NDS_VAR(I) Is Nothing Then NDS_VAR(I) = New NODE_VAR(True)
           NDS_VAR(I).Name = CType(DGR(0, I).Value, String)
           NDS_VAR(I).X = CType(DGR(1, I).Value, Double)
           NDS_VAR(I).Y = CType(DGR(2, I).Value, Double)
-        Next
-      Catch ex As Exception
+        Catch ex As Exception
 
-      End Try
+        End Try
+      Next
 
     End If
   End Sub
