@@ -239,7 +239,13 @@ Public Class FRM_PointList
 
     Private Sub BTN_MoveDown_Click(sender As Object, e As EventArgs) Handles BTN_Move.Click
 
-        Dim T = CDbl(TXT_MoveDown.Text)
+        Dim T As Double
+        Try
+            T = CDbl(TXT_MoveDown.Text)
+        Catch ex As Exception
+            MsgBox(ex.Message, vbOKOnly, MyProgName & ": Value not acceptable")
+            Exit Sub
+        End Try
         For I = 0 To DGR_L.Rows.Count - 1
             If Not DGR_L.Rows(I).IsNewRow Then
                 Dim N As Double = DGR_L.Item(1, I).Value
