@@ -791,7 +791,7 @@ Public Class FRM_RadiusAnalysis
                             Next
 
                             subwayalignmentC.Points(subwayalignmentC.Points.Count - 3).Point = nodesmoothed1
-                            subwayalignmentC.Points(subwayalignmentC.Points.Count - 2).Point = subwayalignmentA.Points(i).Point
+                            subwayalignmentC.Points(subwayalignmentC.Points.Count - 2).Point = subwayalignmentA.Points(i).Point.Clone
                             subwayalignmentC.Points(subwayalignmentC.Points.Count - 1).Point = nodesmoothed2
                             subwayalignmentC.Points(subwayalignmentC.Points.Count - 1).Shape = Geom_Vertex_Shape.Arc_Circle
                             subwayalignmentC.Points(subwayalignmentC.Points.Count - 3).Shape = subwayalignmentA.Points(i).Shape
@@ -803,7 +803,7 @@ Public Class FRM_RadiusAnalysis
                             subwayalignmentC.Points.Add(subwayalignmentA.Points(i).Clone)
                         End If
                         Continue For
-                    ElseIf subwayalignmentA.Points(i).Shape = 1 And subwayalignmentA.Points(i + 1).Shape = 0 Then
+                    ElseIf subwayalignmentA.Points(i).Shape = 1 And subwayalignmentA.Points(i + 1).Shape = 0 And i > 1 Then
                         ' If there is a boolean try to smooth the boolean
 
 
