@@ -414,7 +414,7 @@ Partial Public Class FRM_RT_Wall
         If sender.Text.Length = 0 Then
             Throw New Exception("This Is a required field")
         End If
-        Dim N As Long
+        Dim N As Double
         Dim s As String
         Dim bIS As Boolean
         s = CStr(sender.Text)
@@ -423,9 +423,7 @@ Partial Public Class FRM_RT_Wall
             Throw New Exception("Enter a numeric value")
         End If
         If bIS Then
-            ' CLng rounds before the sign test, so "-0.4" becomes 0 and passes. A value too large
-            ' for Long throws, and the caller reports it.
-            N = CLng(sender.Text)
+            N = CDbl(sender.Text)
             If N < 0 Then
                 Throw New Exception("Enter a positive value")
             End If
