@@ -1,0 +1,52 @@
+Imports System.Reflection
+Imports DEEPEX2014
+Imports DEEPEX2014.MOD_SubwayAlignment
+
+''' <summary>
+''' Mends of issue 96, group h: the expense dialog's write-back after a deleted row and the subway
+''' line smoothing of its second point, each run on plain input through the program's own code.
+''' </summary>
+Public Class Mends96HTests
+
+    <Fact>
+    Public Sub ExpenseRowDeletedInTheGridIsDroppedOnOk()
+        Dim kept = MOD_ProjectManagement.Expenses
+        Try
+            Dim ee As New List(Of MOD_ProjectManagement.GeneralExpense)
+            For k = 0 To 5
+                ee.Add(New MOD_ProjectManagement.GeneralExpense)
+            Next
+            ee(0).EXP.Add(New MOD_ProjectManagement.Expense With {.Name = "Pump", .Cost = 100})
+            ee(0).EXP.Add(New MOD_ProjectManagement.Expense With {.Name = "Crane", .Cost = 250})
+            MOD_ProjectManagement.Expenses = ee
+            ' the first loaded row is deleted, then OK: one expense is left, the crane (there were
+            ' two, the second a blank zero-cost one)
+            FormHandlersTests.OpenDialog("FRM_ProjectExpenses",
+                Sub(f)
+                    CType(FormHandlersTests.M(f, "Egrid"), DataTable())(0).Rows(0).Delete()
+                    f.GetType.GetMethod("BTNOk_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {Nothing, EventArgs.Empty})
+                End Sub)
+            Assert.Equal(1, ee(0).EXP.Count)
+            Assert.Equal("Crane", ee(0).EXP(0).Name)
+            Assert.Equal(250.0, ee(0).EXP(0).Cost)
+        Finally
+            MOD_ProjectManagement.Expenses = kept
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub GentlyBentLineKeepsItsSecondPoint()
+        ' four points with bends of about 3 degrees, too gentle to smooth: all four are kept (the
+        ' second point, at x = 100, was lost)
+        Dim A As New SubwayAlignment
+        For Each p In {New Node3D(0, 0, 0), New Node3D(100, 0, 0), New Node3D(200, 5, 0), New Node3D(300, 15, 0)}
+            A.Points.Add(New AlignmentNode With {.Point = p, .Shape = AlignmentNode.SHAPE_LINE})
+        Next
+        Dim smoothed As Boolean = False
+        Using F As New FRM_RadiusAnalysis()
+            F.CalculateForInduvidualPoints(A, 100, smoothed, 80, 9.81)
+        End Using
+        Assert.Equal({0.0, 100.0, 200.0, 300.0}, A.Points.Select(Function(n) n.Point.X).ToArray)
+    End Sub
+
+End Class
