@@ -388,7 +388,7 @@ NextI:
 #Region "Validate Number"
     Public Sub ValidatePositiveNumber(ByVal sender As Object)
         'This subroutine errors if the input is not a number and positive value
-        Dim n As Long
+        Dim n As Double
         Dim t As String
         Dim tf As Boolean
         Try
@@ -397,7 +397,7 @@ NextI:
             ' discarded.
             If IsNumeric(sender.ToString) = True Then
                 tf = True
-                n = CLng(sender.ToString)
+                n = CDbl(sender.ToString)
             End If
         Catch ex As Exception
         End Try
@@ -410,9 +410,7 @@ NextI:
         tf = IsNumeric(t)
         If tf = False Then Throw New Exception("Enter a numeric value")
         If tf = True Then
-            ' CLng rounds half to even and throws beyond the Long range; "-0.4" becomes 0 and
-            ' passes the sign check.
-            n = CLng(sender.Text)
+            n = CDbl(sender.Text)
             If n < 0 Then Throw New Exception("Enter a positive value")
         End If
     End Sub
