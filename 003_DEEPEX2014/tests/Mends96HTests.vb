@@ -1,12 +1,23 @@
+Imports System.ComponentModel
 Imports System.Reflection
 Imports DEEPEX2014
 Imports DEEPEX2014.MOD_SubwayAlignment
 
 ''' <summary>
-''' Mends of issue 96, group h: the expense dialog's write-back after a deleted row and the subway
-''' line smoothing of its second point, each run on plain input through the program's own code.
+''' Mends of issue 96, group h: the expense dialog's write-back after a deleted row, the subway line
+''' smoothing of its second point and the wall dialog's length after a typed bottom, each run on
+''' plain input through the program's own code.
 ''' </summary>
 Public Class Mends96HTests
+
+    ''' <summary>Types the text and leaves the box as WinForms does: Validating, then Validated unless cancelled.</summary>
+    Private Shared Function Enter(c As Control, text As String) As Boolean
+        c.Text = text
+        Dim e As New CancelEventArgs
+        GetType(Control).GetMethod("OnValidating", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {e})
+        If Not e.Cancel Then GetType(Control).GetMethod("OnValidated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+        Return Not e.Cancel
+    End Function
 
     <Fact>
     Public Sub ExpenseRowDeletedInTheGridIsDroppedOnOk()
@@ -47,6 +58,19 @@ Public Class Mends96HTests
             F.CalculateForInduvidualPoints(A, 100, smoothed, 80, 9.81)
         End Using
         Assert.Equal({0.0, 100.0, 200.0, 300.0}, A.Points.Select(Function(n) n.Point.X).ToArray)
+    End Sub
+
+    <Fact>
+    Public Sub WallBottomTypedInTheDialogSetsItsLength()
+        Dim start As New FormHandlersTests()
+        ' the bottom typed 7.25 below the top: the length box shows 7.25 (it kept the old length,
+        ' which OK then wrote back over the typed bottom)
+        FormHandlersTests.OpenDialog("FRM_QuickWall",
+            Sub(f)
+                Dim top As Double = CDbl(FormHandlersTests.M(f, "TXT_Top").Text)
+                Assert.True(Enter(FormHandlersTests.M(f, "TXT_Bottom"), CStr(top - 7.25)))
+                Assert.Equal(7.25, CDbl(FormHandlersTests.M(f, "TXT_Lwall").Text), 9)
+            End Sub, 0, 0, False, False)
     End Sub
 
 End Class
