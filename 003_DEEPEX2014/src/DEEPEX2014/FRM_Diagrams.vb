@@ -231,25 +231,26 @@ Partial Public Class FRM_Diagrams
                                 ' therefore drawn separately from those of Staging(0).
                                 For k As Integer = 0 To numberOfStages
                                     If .Staging(1).S(k).FShydIsCalculated Then
+                                        Dim n As Integer = If(yc2 Is Nothing, 0, yc2.Length)
                                         '1. DIMENSIONING the vectors
-                                        ReDim Preserve xc2(k)
-                                        ReDim Preserve yc2(k)
+                                        ReDim Preserve xc2(n)
+                                        ReDim Preserve yc2(n)
 
                                         '2.Filling the vectors
-                                        xc2(k) = .Staging(1).S(k).FShyd
-                                        yc2(k) = k
+                                        xc2(n) = .Staging(1).S(k).FShyd
+                                        yc2(n) = k
 
                                         '3.Updating the global box
-                                        If (xc2(k) < minY2) Then 'AGGIORNARE LA BOX GLOBALE
+                                        If (xc2(n) < minY2) Then 'AGGIORNARE LA BOX GLOBALE
                                             ' Second pair, so the minimum and maximum of
                                             ' Staging(1) get their own labels above the point.
                                             ' They are not merged with those of Staging(0).
-                                            minX2 = yc2(k)
-                                            minY2 = xc2(k)
+                                            minX2 = yc2(n)
+                                            minY2 = xc2(n)
                                         End If
-                                        If (xc2(k) > maxY2) Then 'AGGIORNARE LA BOX GLOBALE
-                                            maxX2 = yc2(k)
-                                            maxY2 = xc2(k)
+                                        If (xc2(n) > maxY2) Then 'AGGIORNARE LA BOX GLOBALE
+                                            maxX2 = yc2(n)
+                                            maxY2 = xc2(n)
                                         End If
                                     End If
                                 Next
@@ -409,22 +410,23 @@ Partial Public Class FRM_Diagrams
                                 ' read even when UseConventional is False, so S(k) must exist for
                                 ' every stage in range.
                                 If .UseConventional And .Staging(0).S(k).Use_FS_PAS Then
+                                    Dim n As Integer = If(yc Is Nothing, 0, yc.Length)
                                     '1. DIMENSIONING the vectors
-                                    ReDim Preserve xc(k)
-                                    ReDim Preserve yc(k)
+                                    ReDim Preserve xc(n)
+                                    ReDim Preserve yc(n)
 
                                     '2.Filling the vectors
-                                    xc(k) = .Staging(0).S(k).ToeFSpas
-                                    yc(k) = k
+                                    xc(n) = .Staging(0).S(k).ToeFSpas
+                                    yc(n) = k
 
                                     '3.Updating the global box
-                                    If (xc(k) < minY) Then 'AGGIORNARE LA BOX GLOBALE
-                                        minX = yc(k)
-                                        minY = xc(k)
+                                    If (xc(n) < minY) Then 'AGGIORNARE LA BOX GLOBALE
+                                        minX = yc(n)
+                                        minY = xc(n)
                                     End If
-                                    If (xc(k) > maxY) Then 'AGGIORNARE LA BOX GLOBALE
-                                        maxX = yc(k)
-                                        maxY = xc(k)
+                                    If (xc(n) > maxY) Then 'AGGIORNARE LA BOX GLOBALE
+                                        maxX = yc(n)
+                                        maxY = xc(n)
                                     End If
                                 End If
                             Next
@@ -448,23 +450,24 @@ Partial Public Class FRM_Diagrams
 
                                 For k As Integer = 0 To numberOfStages
                                     If .UseConventional And .Staging(1).S(k).Use_FS_PAS Then
+                                        Dim n As Integer = If(yc2 Is Nothing, 0, yc2.Length)
 
                                         '1. DIMENSIONING the vectors
-                                        ReDim Preserve xc2(k)
-                                        ReDim Preserve yc2(k)
+                                        ReDim Preserve xc2(n)
+                                        ReDim Preserve yc2(n)
 
                                         '2.Filling the vectors
-                                        xc2(k) = .Staging(1).S(k).ToeFSpas
-                                        yc2(k) = k
+                                        xc2(n) = .Staging(1).S(k).ToeFSpas
+                                        yc2(n) = k
 
                                         '3.Updating the global box
-                                        If (xc2(k) < minY2) Then 'AGGIORNARE LA BOX GLOBALE
-                                            minX2 = yc2(k)
-                                            minY2 = xc2(k)
+                                        If (xc2(n) < minY2) Then 'AGGIORNARE LA BOX GLOBALE
+                                            minX2 = yc2(n)
+                                            minY2 = xc2(n)
                                         End If
-                                        If (xc2(k) > maxY2) Then 'AGGIORNARE LA BOX GLOBALE
-                                            maxX2 = yc2(k)
-                                            maxY2 = xc2(k)
+                                        If (xc2(n) > maxY2) Then 'AGGIORNARE LA BOX GLOBALE
+                                            maxX2 = yc2(n)
+                                            maxY2 = xc2(n)
                                         End If
                                     End If
                                 Next
@@ -512,24 +515,25 @@ Partial Public Class FRM_Diagrams
                                 ' Same rule as the passive factor: both operands are always
                                 ' evaluated, so Staging(0).S(k) is read for every k in range.
                                 If .UseConventional And .Staging(0).S(k).Use_FS_ROT Then
+                                    Dim n As Integer = If(yc Is Nothing, 0, yc.Length)
 
 
                                     '1. DIMENSIONING the vectors
-                                    ReDim Preserve xc(k)
-                                    ReDim Preserve yc(k)
+                                    ReDim Preserve xc(n)
+                                    ReDim Preserve yc(n)
 
                                     '2.Filling the vectors
-                                    xc(k) = .Staging(0).S(k).ToeFSrot
-                                    yc(k) = k
+                                    xc(n) = .Staging(0).S(k).ToeFSrot
+                                    yc(n) = k
 
                                     '3.Updating the global box
-                                    If (xc(k) < minY) Then 'AGGIORNARE LA BOX GLOBALE
-                                        minX = yc(k)
-                                        minY = xc(k)
+                                    If (xc(n) < minY) Then 'AGGIORNARE LA BOX GLOBALE
+                                        minX = yc(n)
+                                        minY = xc(n)
                                     End If
-                                    If (xc(k) > maxY) Then 'AGGIORNARE LA BOX GLOBALE
-                                        maxX = yc(k)
-                                        maxY = xc(k)
+                                    If (xc(n) > maxY) Then 'AGGIORNARE LA BOX GLOBALE
+                                        maxX = yc(n)
+                                        maxY = xc(n)
                                     End If
                                 End If
 
@@ -554,23 +558,24 @@ Partial Public Class FRM_Diagrams
 
                                 For k As Integer = 0 To numberOfStages
                                     If .UseConventional And .Staging(1).S(k).Use_FS_ROT Then
+                                        Dim n As Integer = If(yc2 Is Nothing, 0, yc2.Length)
 
                                         '1. DIMENSIONING the vectors
-                                        ReDim Preserve xc2(k)
-                                        ReDim Preserve yc2(k)
+                                        ReDim Preserve xc2(n)
+                                        ReDim Preserve yc2(n)
 
                                         '2.Filling the vectors
-                                        xc2(k) = .Staging(1).S(k).ToeFSrot
-                                        yc2(k) = k
+                                        xc2(n) = .Staging(1).S(k).ToeFSrot
+                                        yc2(n) = k
 
                                         '3.Updating the global box
-                                        If (xc2(k) < minY2) Then 'AGGIORNARE LA BOX GLOBALE
-                                            minX2 = yc2(k)
-                                            minY2 = xc2(k)
+                                        If (xc2(n) < minY2) Then 'AGGIORNARE LA BOX GLOBALE
+                                            minX2 = yc2(n)
+                                            minY2 = xc2(n)
                                         End If
-                                        If (xc2(k) > maxY2) Then 'AGGIORNARE LA BOX GLOBALE
-                                            maxX2 = yc2(k)
-                                            maxY2 = xc2(k)
+                                        If (xc2(n) > maxY2) Then 'AGGIORNARE LA BOX GLOBALE
+                                            maxX2 = yc2(n)
+                                            maxY2 = xc2(n)
                                         End If
                                     End If
 
@@ -619,24 +624,25 @@ Partial Public Class FRM_Diagrams
                                 ' Both operands are evaluated for every stage, and a stage is
                                 ' added only when both are True.
                                 If .UseConventional And .Staging(0).S(k).Use_FS_Embed Then
+                                    Dim n As Integer = If(yc Is Nothing, 0, yc.Length)
 
 
                                     '1. DIMENSIONING the vectors
-                                    ReDim Preserve xc(k)
-                                    ReDim Preserve yc(k)
+                                    ReDim Preserve xc(n)
+                                    ReDim Preserve yc(n)
 
                                     '2.Filling the vectors
-                                    xc(k) = .Staging(0).S(k).ToeFSembed
-                                    yc(k) = k
+                                    xc(n) = .Staging(0).S(k).ToeFSembed
+                                    yc(n) = k
 
                                     '3.Updating the global box
-                                    If (xc(k) < minY) Then 'AGGIORNARE LA BOX GLOBALE
-                                        minX = yc(k)
-                                        minY = xc(k)
+                                    If (xc(n) < minY) Then 'AGGIORNARE LA BOX GLOBALE
+                                        minX = yc(n)
+                                        minY = xc(n)
                                     End If
-                                    If (xc(k) > maxY) Then 'AGGIORNARE LA BOX GLOBALE
-                                        maxX = yc(k)
-                                        maxY = xc(k)
+                                    If (xc(n) > maxY) Then 'AGGIORNARE LA BOX GLOBALE
+                                        maxX = yc(n)
+                                        maxY = xc(n)
                                     End If
                                 End If
                             Next
@@ -663,23 +669,24 @@ Partial Public Class FRM_Diagrams
 
                                 For k As Integer = 0 To numberOfStages
                                     If .UseConventional And .Staging(1).S(k).Use_FS_Embed Then
+                                        Dim n As Integer = If(yc2 Is Nothing, 0, yc2.Length)
 
                                         '1. DIMENSIONING the vectors
-                                        ReDim Preserve xc2(k)
-                                        ReDim Preserve yc2(k)
+                                        ReDim Preserve xc2(n)
+                                        ReDim Preserve yc2(n)
 
                                         '2.Filling the vectors
-                                        xc2(k) = .Staging(1).S(k).ToeFSembed
-                                        yc2(k) = k
+                                        xc2(n) = .Staging(1).S(k).ToeFSembed
+                                        yc2(n) = k
 
                                         '3.Updating the global box
-                                        If (xc2(k) < minY2) Then 'AGGIORNARE LA BOX GLOBALE
-                                            minX2 = yc2(k)
-                                            minY2 = xc2(k)
+                                        If (xc2(n) < minY2) Then 'AGGIORNARE LA BOX GLOBALE
+                                            minX2 = yc2(n)
+                                            minY2 = xc2(n)
                                         End If
-                                        If (xc2(k) > maxY2) Then 'AGGIORNARE LA BOX GLOBALE
-                                            maxX2 = yc2(k)
-                                            maxY2 = xc2(k)
+                                        If (xc2(n) > maxY2) Then 'AGGIORNARE LA BOX GLOBALE
+                                            maxX2 = yc2(n)
+                                            maxY2 = xc2(n)
                                         End If
                                     End If
                                 Next
@@ -826,27 +833,28 @@ Partial Public Class FRM_Diagrams
                             ' -----------------------------------------------------------
                             '1. Left support
                             For k As Integer = 0 To numberOfStages
-                                ' Only stages with a calculated basal factor are added. Stages
-                                ' skipped at the end shorten the curve.
+                                ' Only stages with a calculated basal factor are added. Skipped
+                                ' stages are left out of the curve.
                                 If .Staging(0).S(k).FS_BasalIsCalculated Then
+                                    Dim n As Integer = If(yc Is Nothing, 0, yc.Length)
 
 
                                     '1. DIMENSIONING the vectors
-                                    ReDim Preserve xc(k)
-                                    ReDim Preserve yc(k)
+                                    ReDim Preserve xc(n)
+                                    ReDim Preserve yc(n)
 
                                     '2.Filling the vectors
-                                    xc(k) = .Staging(0).S(k).FS_BasalStability
-                                    yc(k) = k
+                                    xc(n) = .Staging(0).S(k).FS_BasalStability
+                                    yc(n) = k
 
                                     '3.Updating the global box
-                                    If (xc(k) < minY) Then 'AGGIORNARE LA BOX GLOBALE
-                                        minX = yc(k)
-                                        minY = xc(k)
+                                    If (xc(n) < minY) Then 'AGGIORNARE LA BOX GLOBALE
+                                        minX = yc(n)
+                                        minY = xc(n)
                                     End If
-                                    If (xc(k) > maxY) Then 'AGGIORNARE LA BOX GLOBALE
-                                        maxX = yc(k)
-                                        maxY = xc(k)
+                                    If (xc(n) > maxY) Then 'AGGIORNARE LA BOX GLOBALE
+                                        maxX = yc(n)
+                                        maxY = xc(n)
                                     End If
                                 End If
                             Next
@@ -874,24 +882,25 @@ Partial Public Class FRM_Diagrams
                                     ' Same condition for Staging(1), whose points go into the
                                     ' second pair.
                                     If .Staging(1).S(k).FS_BasalIsCalculated Then
+                                        Dim n As Integer = If(yc2 Is Nothing, 0, yc2.Length)
 
 
                                         '1. DIMENSIONING the vectors
-                                        ReDim Preserve xc2(k)
-                                        ReDim Preserve yc2(k)
+                                        ReDim Preserve xc2(n)
+                                        ReDim Preserve yc2(n)
 
                                         '2.Filling the vectors
-                                        xc2(k) = .Staging(1).S(k).FS_BasalStability
-                                        yc2(k) = k
+                                        xc2(n) = .Staging(1).S(k).FS_BasalStability
+                                        yc2(n) = k
 
                                         '3.Updating the global box
-                                        If (xc2(k) < minY2) Then 'AGGIORNARE LA BOX GLOBALE
-                                            minX2 = yc2(k)
-                                            minY2 = xc2(k)
+                                        If (xc2(n) < minY2) Then 'AGGIORNARE LA BOX GLOBALE
+                                            minX2 = yc2(n)
+                                            minY2 = xc2(n)
                                         End If
-                                        If (xc2(k) > maxY2) Then 'AGGIORNARE LA BOX GLOBALE
-                                            maxX2 = yc2(k)
-                                            maxY2 = xc2(k)
+                                        If (xc2(n) > maxY2) Then 'AGGIORNARE LA BOX GLOBALE
+                                            maxX2 = yc2(n)
+                                            maxY2 = xc2(n)
                                         End If
                                     End If
                                 Next
