@@ -464,7 +464,11 @@ Partial Friend Class FRM_DrawGenericTunnel
                     End If
                 End If
             ElseIf GenericTunTemp.ExPolUser.pointlist.Count > 2 And insidewindow = False Then
-                If DrawingTool = "Line" Then
+                If GenericTunTemp.ExPolUser.pointlist(GenericTunTemp.ExPolUser.pointlist.Count - 1).x = GenericTunTemp.ExPolUser.pointlist(0).x And GenericTunTemp.ExPolUser.pointlist(GenericTunTemp.ExPolUser.pointlist.Count - 1).y = GenericTunTemp.ExPolUser.pointlist(0).y Then
+                    CadPoint.Location = mouselocation
+                    CadPoint.Text = "Loop already closed"
+                    errormessage = True
+                ElseIf DrawingTool = "Line" Then
                     GenericTunTemp.ExPolUser.pointlist.Add(GenericTunTemp.ExPolUser.pointlist(0)) 'end =0 in order for loop to work
 
                     DrawLine = False
