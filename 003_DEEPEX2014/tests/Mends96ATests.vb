@@ -1,0 +1,57 @@
+Imports DEEPEX2014
+
+''' <summary>
+''' Mends of issue 96, group a: the diagrams form's safety-factor curve with a stage not calculated
+''' and its settlement labels, drawn by the form's own addGraphs on a new project.
+''' </summary>
+Public Class Mends96ATests
+
+    <Fact>
+    Public Sub SafetyFactorCurveLeavesOutAStageNotCalculated()
+        ' stage 0 not calculated, stage 1 with FS-HYD 1.5: one point (1; 1.5), no false (0; 0)
+        Dim start As New FormHandlersTests()
+        Dim DS = MOD_3D_Project.Project3D.DesignSections(0)
+        DeepCommandCenter.AddStageDS(DS, MOD_3D_Project.Project3D)
+        DS.Staging(0).S(0).FShydIsCalculated = False
+        DS.UseRightWall = False
+        DS.Staging(0).S(1).FShydIsCalculated = True
+        DS.Staging(0).S(1).FShyd = 1.5
+        Dim closer = FormHandlersTests.CloseMessageBoxes()
+        Dim b As FRM_Diagrams
+        Try
+            b = New FRM_Diagrams(0)
+            b.addGraphs(b.graph, Reports.lstr(2300), Reports.lstr(2323), 1, 0, 1, 0)
+        Finally
+            closer.Dispose()
+        End Try
+        Dim pts = b.graph.GraphControl.GraphPane.CurveList(0).Points
+        Assert.Equal(1, pts.Count)
+        Assert.Equal(1.0, pts(0).X)
+        Assert.Equal(1.5, pts(0).Y)
+    End Sub
+
+    <Fact>
+    Public Sub SettlementLabelsMarkTheLeastAndGreatestSettlement()
+        ' settlements 1, 3, 2 at x 0, 5, 10 (drawn as -1, -3, -2): labels at (5; -3) and (0; -1)
+        Dim start As New FormHandlersTests()
+        Dim DS = MOD_3D_Project.Project3D.DesignSections(0)
+        DeepCommandCenter.AddStageDS(DS, MOD_3D_Project.Project3D)
+        DS.UseRightWall = False
+        Dim S = DS.Staging(0).S(1)
+        S.SETTL_Calculated = True
+        S.SETTL_dv = {1.0, 3.0, 2.0}
+        S.SETTL_xy = {New Dpoint With {.X = 0}, New Dpoint With {.X = 5}, New Dpoint With {.X = 10}}
+        Dim closer = FormHandlersTests.CloseMessageBoxes()
+        Dim b As FRM_Diagrams
+        Try
+            b = New FRM_Diagrams(0)
+            b.addGraphs(b.graph, Reports.lstr(2300), Reports.lstr(2322), 1, 0, 1, 0)
+        Finally
+            closer.Dispose()
+        End Try
+        Dim at = b.graph.GraphControl.GraphPane.GraphObjList.OfType(Of ZedGraph.TextObj) _
+            .Select(Function(t) Tuple.Create(t.Location.X, t.Location.Y)).ToList()
+        Assert.Equal({Tuple.Create(5.0, -3.0), Tuple.Create(0.0, -1.0)}, at)
+    End Sub
+
+End Class
