@@ -2,7 +2,8 @@ Imports DEEPEX2014
 
 ''' <summary>
 ''' Mends of issue 96, group a: the diagrams form's safety-factor curve with a stage not calculated
-''' and its settlement labels, drawn by the form's own addGraphs on a new project.
+''' and its settlement labels, drawn by the form's own addGraphs on a new project, and the Clough
+''' reference curves' excavation height.
 ''' </summary>
 Public Class Mends96ATests
 
@@ -52,6 +53,36 @@ Public Class Mends96ATests
         Dim at = b.graph.GraphControl.GraphPane.GraphObjList.OfType(Of ZedGraph.TextObj) _
             .Select(Function(t) Tuple.Create(t.Location.X, t.Location.Y)).ToList()
         Assert.Equal({Tuple.Create(5.0, -3.0), Tuple.Create(0.0, -1.0)}, at)
+    End Sub
+
+    <Fact>
+    Public Sub CloughReferenceCurvesScaleByTheExcavationAtTheWall()
+        ' the left surface ends at 0 beside the wall, the right one is at -10: H is 10 whether the
+        ' far left point is at 2 or at 0, so the FS 1.1 reference curve is the same
+        Dim start As New FormHandlersTests()
+        Dim DS = MOD_3D_Project.Project3D.DesignSections(0)
+        Dim S = DS.Staging(0).S(0)
+        S.Clough_Calculate = True
+        S.Clough_IsCalculated = True
+        S.EI_Stiff = 100
+        S.DX_Clough = 1
+        S.DX_CloughP = 0.1
+        S.FS_Clouph = 1.5
+        S.SurfaceR = {New Dpoint With {.X = 0, .Y = -10}}
+        Dim Reference = Function(farLeftY As Double) As Double()
+                            S.SurfaceL = {New Dpoint With {.X = -20, .Y = farLeftY}, New Dpoint With {.X = 0, .Y = 0}}
+                            Dim b As New FRM_Diagrams(0)
+                            Dim args As Object() = {b.graph, DS.Staging(0).S, DS.ProjectInfo, False, Nothing, True, DS.MyInfo}
+                            GetType(FRM_Diagrams).GetMethod("addClough", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(b, args)
+                            Dim c = b.graph.GraphControl.GraphPane.CurveList(0)
+                            Return Enumerable.Range(0, c.Points.Count).Select(Function(i) c.Points(i).Y).ToArray()
+                        End Function
+        Dim closer = FormHandlersTests.CloseMessageBoxes()
+        Try
+            Assert.Equal(Reference(0), Reference(2))
+        Finally
+            closer.Dispose()
+        End Try
     End Sub
 
 End Class
