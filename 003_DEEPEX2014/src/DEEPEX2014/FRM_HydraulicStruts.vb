@@ -10,15 +10,14 @@ Partial Public Class FRM_HydraulicStruts
     Friend WithEvents LAB_L14 As Label
 
     ''' <summary>
-    ''' Dim at class level makes this Private to the form. It has no initializer, so it stays
-    ''' Nothing until assigned, and any use before that throws a NullReferenceException.
+    ''' Dim at class level makes this Private to the form. It starts empty and the constructor
+    ''' fills it with the project's hydraulic struts.
     ''' </summary>
-    Dim MyST1 As List(Of MOD_HydraulicStruts.HydraulicStrut)
+    Dim MyST1 As New List(Of MOD_HydraulicStruts.HydraulicStrut)
     ''' <summary>
-    ''' L1 is Private and starts as Nothing, like MyST1, so it must be assigned before any call on
-    ''' it.
+    ''' L1 is Private and starts empty, like MyST1, and is kept the same length.
     ''' </summary>
-    Dim L1 As List(Of Integer)
+    Dim L1 As New List(Of Integer)
     ''' <summary>
     ''' This string starts as Nothing, and concatenating it yields an empty string until a value is
     ''' assigned.
