@@ -35,7 +35,7 @@ Partial Public Class FRM_HydraulicStruts
         Dim J As Integer
         Dim objtxt3 As String = sender.text
         J = LST_Struts.SelectedIndex
-        MyST1(J).Ahydraulics = sender.Text
+        MyST1(J).Lhydraulics = sender.Text
     End Sub
 
     Private Sub TXT_Lhydraulics_Validating(sender As Object, e As CancelEventArgs) Handles TXT_Lhydraulics.Validating
