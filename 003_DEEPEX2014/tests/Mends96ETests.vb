@@ -36,6 +36,20 @@ Public Class Mends96ETests
     End Sub
 
     <Fact>
+    Public Sub CapacityEnvelopeSavedEmptyOpensWithNoRows()
+        ' a profile saved with no rows reads back with P and L as Nothing; it opens with an empty grid
+        Dim args As Object() = {New MOD_HydraulicStruts.StrutCapacityEnvelopeProfile With {.Name = "ULT 1"}}
+        Dim rows As Integer = -1
+        FormHandlersTests.OpenDialog("FRM_HydStrutCapEnvelope",
+            Sub(f)
+                Dim g = CType(FormHandlersTests.M(f, "DGV"), DataGridView)
+                rows = g.Rows.Cast(Of DataGridViewRow)().Count(Function(r) Not r.IsNewRow)
+                Click(FormHandlersTests.M(f, "BTNCancel"))
+            End Sub, args)
+        Assert.Equal(0, rows)
+    End Sub
+
+    <Fact>
     Public Sub CancelLeavesTheCallersUnnamedMomentResultsUnnamed()
         ' one moment result with no name; the list shows "1" and Cancel is pressed: the caller's
         ' result keeps its empty name (the default name was written into the caller's object)
