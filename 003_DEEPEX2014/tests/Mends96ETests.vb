@@ -65,4 +65,31 @@ Public Class Mends96ETests
         Assert.Equal("", R.INCL_NAME)
     End Sub
 
+    <Fact>
+    Public Sub HydraulicStrutEditorStoresTheTypedHydraulicsLength()
+        ' one project strut; the editor opens on it, 2.5 is typed as the hydraulics length and OK
+        ' is pressed: the strut has that length and its area is unchanged (the editor threw at
+        ' opening, and the length box stored into the area)
+        Dim P3 = MOD_3D_Project.Project3D
+        Dim H As New MOD_HydraulicStruts.HydraulicStrut(True, P3.GeneralInfo, P3.Steel, True)
+        Dim A0 = H.Ahydraulics
+        P3.HydraulicStruts = New List(Of MOD_HydraulicStruts.HydraulicStrut) From {H}
+        ModMain.IsCalculated = False
+        Dim valid As Boolean
+        FormHandlersTests.OpenDialog("FRM_HydraulicStruts",
+            Sub(f)
+                Dim t = CType(FormHandlersTests.M(f, "TXT_Lhydraulics"), Control)
+                t.Text = "2.5"
+                Dim e As New System.ComponentModel.CancelEventArgs
+                GetType(Control).GetMethod("OnValidating", BF).Invoke(t, {e})
+                valid = Not e.Cancel
+                If valid Then GetType(Control).GetMethod("OnValidated", BF).Invoke(t, {EventArgs.Empty})
+                Click(FormHandlersTests.M(f, "BTNOk"))
+            End Sub, 0)
+        Assert.True(valid)
+        Assert.Equal(1, P3.HydraulicStruts.Count)
+        Assert.Equal(2.5, P3.HydraulicStruts(0).Lhydraulics)
+        Assert.Equal(A0, P3.HydraulicStruts(0).Ahydraulics)
+    End Sub
+
 End Class
