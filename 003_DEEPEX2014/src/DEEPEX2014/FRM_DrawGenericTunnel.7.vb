@@ -13,7 +13,7 @@ Partial Class FRM_DrawGenericTunnel
     Inherits System.Windows.Forms.Form
 
     Private Sub RichTextBox10(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button14.MouseHover
-        Static toolTip1 As New System.Windows.Forms.ToolTip()
+        Dim toolTip1 As System.Windows.Forms.ToolTip = NewHoverTip()
         ' Set up the ToolTip text.
         toolTip1.UseFading = False
         toolTip1.UseAnimation = False
@@ -30,7 +30,7 @@ Partial Class FRM_DrawGenericTunnel
 
     End Sub
     Private Sub RichTextBox13(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button13.MouseHover
-        Static toolTip1 As New System.Windows.Forms.ToolTip()
+        Dim toolTip1 As System.Windows.Forms.ToolTip = NewHoverTip()
         ' Set up the ToolTip text.
         toolTip1.UseFading = False
         toolTip1.UseAnimation = False
@@ -44,7 +44,7 @@ Partial Class FRM_DrawGenericTunnel
 
     End Sub
     Private Sub RichTextBox16(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button16.MouseHover
-        Static toolTip1 As New System.Windows.Forms.ToolTip()
+        Dim toolTip1 As System.Windows.Forms.ToolTip = NewHoverTip()
         ' Set up the ToolTip text.
         toolTip1.UseFading = False
         toolTip1.UseAnimation = False
