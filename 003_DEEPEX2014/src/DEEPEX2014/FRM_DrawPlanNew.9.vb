@@ -333,8 +333,6 @@ Namespace DEEPEX2014
                 If P3.CandidateStationsVisible IsNot Nothing Then
                     ' A product above 5 lets candidate stations show at almost any zoom.
                     If myG.ScaleX * ScalingFactor > 5 Then
-                        Dim MyPen = New Pen(Color.Blue, 3)
-                        MyPen.DashStyle = Drawing2D.DashStyle.Solid
                         For Each IndexI In P3.CandidateStationsVisible
                             Dim STCND = P3.SubwayOptimizer.StationOptions(IndexI)
                             For Each ST As StationTemplate In STCND.ST
@@ -343,7 +341,6 @@ Namespace DEEPEX2014
                                 End If
                             Next
                         Next
-                        MyPen.Dispose()
                     End If
                 End If
             End If
@@ -351,8 +348,6 @@ Namespace DEEPEX2014
             ' Surcharges need a product above 50 and may have no plan path, which is skipped.
             If myG.ScaleX * ScalingFactor > 50 Then
                 If P3.UniformAreaSurcharges.Count > 0 Then
-                    Dim MyPen = New Pen(Color.Blue, 3)
-                    MyPen.DashStyle = Drawing2D.DashStyle.Solid
                     For Each UN In P3.UniformAreaSurcharges
                         If UN.DetectPathPlan IsNot Nothing Then
                             If UN.DetectPathPlan.IsSelected Then
@@ -360,7 +355,6 @@ Namespace DEEPEX2014
                             End If
                         End If
                     Next
-                    MyPen.Dispose()
                 End If
             End If
 
