@@ -113,7 +113,7 @@ Public Class FormHandlersTests
     End Function
 
     ''' <summary>A click as the user's: the button may sit on a tab page that is not shown.</summary>
-    Private Shared Sub Click(c As Control)
+    Friend Shared Sub Click(c As Control)
         GetType(Control).GetMethod("OnClick", BF).Invoke(c, {EventArgs.Empty})
     End Sub
 

@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports DEEPEX2014
 
 ''' <summary>
@@ -6,15 +5,9 @@ Imports DEEPEX2014
 ''' the extruded structure dialogs keep on OK, each opened as its caller opens it.
 ''' </summary>
 Public Class Mends96CTests
-    Private Const BF As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
-
     ''' <summary>A new project made by the program's start, as the forms' handler tests make it.</summary>
     Public Sub New()
         Dim start As New FormHandlersTests()
-    End Sub
-
-    Private Shared Sub Click(c As Object)
-        GetType(Control).GetMethod("OnClick", BF).Invoke(c, {EventArgs.Empty})
     End Sub
 
     <Fact>
@@ -27,8 +20,8 @@ Public Class Mends96CTests
             Sub(f)
                 form = f
                 CType(FormHandlersTests.M(f, "TXT_vb"), TextBox).Text = "1"
-                Click(FormHandlersTests.M(f, "BTN_EST"))
-                Click(FormHandlersTests.M(f, "BTN_Accept"))
+                FormHandlersTests.Click(FormHandlersTests.M(f, "BTN_EST"))
+                FormHandlersTests.Click(FormHandlersTests.M(f, "BTN_Accept"))
             End Sub, 30.0, 0.0)
         Assert.True(form.GetVals)
         Assert.Equal(15000, form.mVal, 6)
@@ -43,7 +36,7 @@ Public Class Mends96CTests
             Sub(f)
                 form = f
                 CType(FormHandlersTests.M(f, "TXT_m"), TextBox).Text = ""
-                Click(FormHandlersTests.M(f, "BTN_Accept"))
+                FormHandlersTests.Click(FormHandlersTests.M(f, "BTN_Accept"))
             End Sub, 30.0, 0.0)
         Assert.False(form.GetVals)
         Assert.Equal(-1, form.mVal)
@@ -56,7 +49,7 @@ Public Class Mends96CTests
         FormHandlersTests.OpenDialog("FRM_EmbankmentTemplate",
             Sub(f)
                 CType(FormHandlersTests.M(f, "TXT_STC_SPACEH"), TextBox).Text = "5"
-                Click(FormHandlersTests.M(f, "BTNOk"))
+                FormHandlersTests.Click(FormHandlersTests.M(f, "BTNOk"))
             End Sub, args)
         Assert.Equal(5.0, CType(args(0), MOD_EmbankmentTemplate.EmbankmentTemplate).STONEC_SPACING)
     End Sub
@@ -70,7 +63,7 @@ Public Class Mends96CTests
             Sub(f)
                 CType(FormHandlersTests.M(f, "TXT_OverallScore"), TextBox).Text = "3.5"
                 CType(FormHandlersTests.M(f, "TXT_InitialScore"), TextBox).Text = "1.5"
-                Click(FormHandlersTests.M(f, "BTNOk"))
+                FormHandlersTests.Click(FormHandlersTests.M(f, "BTNOk"))
             End Sub, args)
         Dim E = CType(args(0), MOD_ExtrudedStructure.ExtrudedStructure)
         Assert.Equal(3.5, E.CategoryScore.OverallScore)
