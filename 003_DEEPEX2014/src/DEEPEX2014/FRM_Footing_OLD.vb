@@ -656,17 +656,11 @@ Public Class FRM_Footing_OLD
     ''' lateral-load and fixity options are hidden.
     ''' </summary>
     Private Sub DVG_Piles_UserDeletingRow(sender As Object, e As DataGridViewRowEventArgs) Handles DGV_PILES.UserDeletedRow
-        Dim I As Integer
-        Try
-            I = DGV_PILES.CurrentRow.Index
-            I = nPileRowDeleting
-        Catch ex As Exception
-            I = nPileRowDeleting
+        If DGV_PILES.CurrentRow Is Nothing Then
             PAN_LAT_FORCE.Visible = False
             CHK_PilesAreFixed.Visible = False
-
-        End Try
-        tempFT.Piles.RemoveAt(I)
+        End If
+        tempFT.Piles.RemoveAt(nPileRowDeleting)
     End Sub
 
     Public Sub Form_loading(sender As Object, e As EventArgs) Handles Me.Load
