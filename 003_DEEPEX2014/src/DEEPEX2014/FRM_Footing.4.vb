@@ -8,7 +8,6 @@ Partial Class FRM_Footing
         Dim iline As String()
         Dim nLoad As Integer
         Dim lineando As String
-        Dim L As System.IO.StreamReader
         Dim myOpenFileDialog As New OpenFileDialog
         myOpenFileDialog.ShowDialog()
         If myOpenFileDialog.FileName = "" Then Exit Sub
@@ -20,8 +19,7 @@ Partial Class FRM_Footing
             tempFT.MyLoads.RemoveAt(i)
         Next
 
-        L = New System.IO.StreamReader(myOpenFileDialog.FileName)
-        Using L
+        Using L As New System.IO.StreamReader(myOpenFileDialog.FileName)
             ' The first line is read and split but never used as a load, so the file's first row is
             ' always skipped.
             lineando = L.ReadLine
