@@ -117,7 +117,6 @@ Public Class FRM_HYDWALE_JOINT_TYPE
 
     Private Sub BTNOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTNOk.Click
         If Not (IsValidNumber(TXT_J_L1) AndAlso IsValidNumber(TXT_JL_2) AndAlso IsValidNumber(TXT_JL_L3) AndAlso IsValidNumber(TXT_JL_B) AndAlso IsValidNumber(TXT_JL_PIN) AndAlso IsValidNumber(TXT_JL_PinOffset)) Then
-            Me.DialogResult = DialogResult.None
             Exit Sub
         End If
         GetValues = True
