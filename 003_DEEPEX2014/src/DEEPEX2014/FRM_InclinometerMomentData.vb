@@ -487,7 +487,6 @@ Public Class FRM_InclinometerMomentData
         Try
             Dim o As MOD_InclinometerMomentConnector.InclinometerMomentResult = New MOD_InclinometerMomentConnector.InclinometerMomentResult
             GetFRM(o)
-            Dim DEL As Double = Val(TXT_Dx.Text)
             If o.dx Is Nothing Then Exit Sub
             If o.dx.Count = 0 Then Exit Sub
             ' All three columns change sign together so fitted values and moments stay consistent
