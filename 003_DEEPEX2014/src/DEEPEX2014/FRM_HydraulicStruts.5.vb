@@ -543,6 +543,7 @@ L2:
                 PrintLine(FileNum, Output)
                 FileClose(FileNum)
             Catch ex As Exception
+                FileClose(FileNum)
                 MsgBox(ex.Message, MsgBoxStyle.Exclamation, MyProgName)
             End Try
 
