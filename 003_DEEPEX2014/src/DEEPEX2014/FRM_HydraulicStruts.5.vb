@@ -322,26 +322,20 @@ L2:
     End Sub
 #End Region
 #Region "FUNCTIONS FOR LEFT CHANGE OF AREA DATAGRIDVIEW"
-    ' Index of the transition row being deleted, read before the grid drops the row.
-    Private DeletingTransitionRow As Integer = -1
-
-    Private Sub DGV_LR_DeletingRow(ByVal sender As Object, ByVal e As DataGridViewRowCancelEventArgs) Handles DGV_L.UserDeletingRow, DGV_R.UserDeletingRow
-        DeletingTransitionRow = e.Row.Index
-    End Sub
-
-    Private Sub DGV_L_DeleteRow(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowEventArgs) Handles DGV_L.UserDeletedRow
+    ' These run before the grid drops the row, while it still has its index.
+    Private Sub DGV_L_DeleteRow(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowCancelEventArgs) Handles DGV_L.UserDeletingRow
         Dim strutIndex, nRow As Integer
         strutIndex = LST_Struts.SelectedIndex
-        nRow = DeletingTransitionRow
+        nRow = e.Row.Index
         ' The first left transition is never removed from the list.
         If nRow < 1 Then Exit Sub
         MyST1(strutIndex).LeftTransitions.RemoveAt(nRow)
     End Sub
 
-    Private Sub DGV_R_DeleteRow(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowEventArgs) Handles DGV_R.UserDeletedRow
+    Private Sub DGV_R_DeleteRow(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowCancelEventArgs) Handles DGV_R.UserDeletingRow
         Dim strutIndex, nRow As Integer
         strutIndex = LST_Struts.SelectedIndex
-        nRow = DeletingTransitionRow
+        nRow = e.Row.Index
         MyST1(strutIndex).RightTransitions.RemoveAt(nRow)
 
     End Sub
