@@ -14,18 +14,14 @@ Public Class Mends96DTests
         Dim start As New FormHandlersTests()
     End Sub
 
-    Private Shared Sub Click(c As Object)
-        GetType(Control).GetMethod("OnClick", BF).Invoke(c, {EventArgs.Empty})
-    End Sub
-
     <Fact>
     Public Sub DeletingARowOtherThanTheCurrentOneErasesThatRowsFooting()
         ' two footings, the current cell on the first; the user deletes the second row
         MOD_3D_Project.Project3D.Footings.Clear()
         FormHandlersTests.OpenDialog("FRM_FootingsManual",
             Sub(f)
-                Click(FormHandlersTests.M(f, "BTN_Add_SurW"))
-                Click(FormHandlersTests.M(f, "BTN_Add_SurW"))
+                FormHandlersTests.Click(FormHandlersTests.M(f, "BTN_Add_SurW"))
+                FormHandlersTests.Click(FormHandlersTests.M(f, "BTN_Add_SurW"))
                 Dim D = CType(FormHandlersTests.M(f, "DGR"), DataGridView)
                 Assert.Equal(2, D.Rows.Count)
                 D.CurrentCell = D(0, 0)
