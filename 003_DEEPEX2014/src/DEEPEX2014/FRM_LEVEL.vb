@@ -372,9 +372,6 @@ Public Class FRM_LEVEL
                 End If
             End If
         Next
-        ' After the For loop, js is one past JJ2. This brings it back to the last section
-        ' processed.
-        js -= 1
         If nSECT < 0 Then
             ' The shift L - EL uses the wall top read from the last section in the loop.
             If CHK_Move.GetItemChecked(2) AndAlso Res = 1 Then
