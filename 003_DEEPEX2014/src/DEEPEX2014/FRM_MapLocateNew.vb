@@ -192,7 +192,6 @@ Public Class FRM_MapLocateNew
             If M.Img IsNot Nothing Then
                 Using fstr As IO.StreamReader = New IO.StreamReader(MapReference.MapDirectory & MapReference.MapImageFileName)
                     Dim b As Bitmap = Bitmap.FromStream(fstr.BaseStream)
-                    fstr.Close()
                     BTN_Regen.Image = b
                 End Using
             End If
