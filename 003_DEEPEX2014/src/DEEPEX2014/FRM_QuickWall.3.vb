@@ -452,7 +452,7 @@ losts:
             DrawWallSectionTemp(Wi, tempGr, W)
         End Using
         PIC_Draw1.Image = bmpGEN
-        If oldBmp IsNot Nothing AndAlso oldBmp IsNot bmpGEN Then oldBmp.Dispose()
+        If oldBmp IsNot Nothing Then oldBmp.Dispose()
         PIC_Draw1.Refresh()
     End Sub
 
