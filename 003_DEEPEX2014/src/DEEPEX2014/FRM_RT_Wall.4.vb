@@ -376,8 +376,8 @@ Partial Public Class FRM_RT_Wall
             .ConcMatIndex = CBX_ConcMat.SelectedIndex
             .ConcSteelIndex = CBX_RebarMat.SelectedIndex
 
-            ' Math.Max turns a negative index into 0, the first type.
-            .Type = Math.Max(If(ListViewType.SelectedIndices.Count > 0, ListViewType.SelectedIndices(0), 0), 0)
+            ' With no type selected, 0, the first type, is used.
+            .Type = If(ListViewType.SelectedIndices.Count > 0, ListViewType.SelectedIndices(0), 0)
 
             If .Type = RetainingStructureType.USER Then
                 .useUserPTS = True
