@@ -189,8 +189,6 @@ Public Class FRM_PointList
     End Sub
 
     Private Sub DGV_CellValidating(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellValidatingEventArgs) Handles DGR_L.CellValidating
-        Dim N As Int32 = DGR_L.CurrentCell.ColumnIndex
-        Dim M As Int32 = DGR_L.CurrentCell.RowIndex
         Dim K As Int32 = DGR_L.Rows.Count - 1
         ' If the value cannot be converted to Double, the message is shown and e.Cancel keeps
         ' focus in the cell.
