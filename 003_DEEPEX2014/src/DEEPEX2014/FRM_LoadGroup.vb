@@ -411,7 +411,6 @@ Public Class FRM_LoadGroup
         Dim s, s1 As String
         ErrorProvider1.SetError(sender, "")
         s = sender.text
-        s1 = ""
         Dim i1 As Integer = LST.SelectedIndex
         Dim i As Integer
         Try
