@@ -104,7 +104,7 @@ Public Class FormHandlersTests
     End Function
 
     ''' <summary>Types the text and leaves the box as WinForms does: Validating, then Validated unless cancelled.</summary>
-    Private Shared Function Enter(c As Control, text As String) As Boolean
+    Friend Shared Function Enter(c As Control, text As String) As Boolean
         c.Text = text
         Dim e As New CancelEventArgs
         GetType(Control).GetMethod("OnValidating", BF).Invoke(c, {e})
