@@ -14,10 +14,6 @@ Public Class Mends96GTests
         Dim start As New FormHandlersTests()
     End Sub
 
-    Private Shared Sub Click(c As Object)
-        GetType(Control).GetMethod("OnClick", BF).Invoke(c, {EventArgs.Empty})
-    End Sub
-
     <Fact>
     Public Sub OmegaEnteredIsStoredInTheColumnSection()
         If MOD_ConcreteElements.Sections_Columns Is Nothing Then MOD_ConcreteElements.Sections_Columns = {New MOD_ConcreteSections.ConcreteSection(1)}
@@ -28,7 +24,7 @@ Public Class Mends96GTests
                 T.Text = "0.35"
                 Dim e As New CancelEventArgs
                 GetType(Control).GetMethod("OnValidating", BF).Invoke(T, {e})
-                Click(FormHandlersTests.M(f, "BTNOk"))
+                FormHandlersTests.Click(FormHandlersTests.M(f, "BTNOk"))
             End Sub, 0, 0, 0, 0.0, 0.1, 0.2, 0.3, 0.9)
         Assert.Equal(0.35, MOD_ConcreteElements.Elements_Columns(0).Sections(0).omega)
     End Sub
