@@ -1,4 +1,3 @@
-Imports System.ComponentModel
 Imports System.Reflection
 Imports DEEPEX2014
 Imports DEEPEX2014.MOD_SubwayAlignment
@@ -9,15 +8,6 @@ Imports DEEPEX2014.MOD_SubwayAlignment
 ''' plain input through the program's own code.
 ''' </summary>
 Public Class Mends96HTests
-
-    ''' <summary>Types the text and leaves the box as WinForms does: Validating, then Validated unless cancelled.</summary>
-    Private Shared Function Enter(c As Control, text As String) As Boolean
-        c.Text = text
-        Dim e As New CancelEventArgs
-        GetType(Control).GetMethod("OnValidating", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {e})
-        If Not e.Cancel Then GetType(Control).GetMethod("OnValidated", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
-        Return Not e.Cancel
-    End Function
 
     <Fact>
     Public Sub ExpenseRowDeletedInTheGridIsDroppedOnOk()
@@ -68,7 +58,7 @@ Public Class Mends96HTests
         FormHandlersTests.OpenDialog("FRM_QuickWall",
             Sub(f)
                 Dim top As Double = CDbl(FormHandlersTests.M(f, "TXT_Top").Text)
-                Assert.True(Enter(FormHandlersTests.M(f, "TXT_Bottom"), CStr(top - 7.25)))
+                Assert.True(FormHandlersTests.Enter(FormHandlersTests.M(f, "TXT_Bottom"), CStr(top - 7.25)))
                 Assert.Equal(7.25, CDbl(FormHandlersTests.M(f, "TXT_Lwall").Text), 9)
             End Sub, 0, 0, False, False)
     End Sub
