@@ -1,8 +1,8 @@
 Namespace DEEPEX2014
 Public Class FRM_RadiusAnalysis
     ''' <summary>
-    ''' Set when OK is pressed, before the smoothing runs, and set back to False when the smoothing
-    ''' fails and the dialog stays open.
+    ''' Set when OK is pressed and the smoothing succeeds; a failed smoothing leaves it False and the
+    ''' dialog open.
     ''' </summary>
     Public Pressed_Ok As Boolean = False
     Public TrainVelocity As Double = 35 'km/h
@@ -70,7 +70,6 @@ Public Class FRM_RadiusAnalysis
         Me.ShowDialog()
     End Sub
     Private Sub BTNOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTNOk.Click
-        Pressed_Ok = True
         ' Reads back whatever TextBox2 shows, so a radius typed in User Defined mode is used as
         ' typed, in the unit shown beside it. Text with no number leaves Radius at its previous
         ' value.
@@ -80,11 +79,10 @@ Public Class FRM_RadiusAnalysis
         End If
         CalculateAllAngles()
         ' On failure the dialog stays open so the inputs can be changed and OK pressed again, and
-        ' Pressed_Ok goes back to False until a press succeeds.
+        ' Pressed_Ok stays False until a press succeeds.
         If calculationfailed = False Then
+            Pressed_Ok = True
             Me.Close()
-        Else
-            Pressed_Ok = False
         End If
         ' Cleared after every press so a failure is not carried into the next one.
         calculationfailed = False
