@@ -157,11 +157,7 @@ Public Class FRM_FloodAnalysisSettings
 
     Private Sub CBX_WaterVelocityDistribution_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CBX_WaterVelocityDistribution.SelectedIndexChanged
 
-        If Me.CBX_WaterVelocityDistribution.SelectedIndex = 2 Then
-            PAN_VPERCENT_BASE.Visible = True
-        Else
-            PAN_VPERCENT_BASE.Visible = False
-        End If
+        PAN_VPERCENT_BASE.Visible = (Me.CBX_WaterVelocityDistribution.SelectedIndex = 2)
 
     End Sub
 
