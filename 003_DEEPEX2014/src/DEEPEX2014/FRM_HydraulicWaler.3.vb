@@ -32,8 +32,7 @@ Partial Public Class FRM_HydraulicWaler
 
             Dim myWale As HydraulicWale = New HydraulicWale(Project3D.GeneralInfo.UnitSystem, False)
 
-            Dim imported As Boolean = myWale.FromDataBaseString("~", MyVersion, fileloc, Project3D.GeneralInfo)
-            If (imported) Then
+            If (myWale.FromDataBaseString("~", MyVersion, fileloc, Project3D.GeneralInfo)) Then
 
                 myWale.TAG = HydraulicWale.GetNextTag()
 
@@ -156,8 +155,7 @@ Partial Public Class FRM_HydraulicWaler
             ' it is copied back only if parsing succeeds. A failed parse leaves HW(pos) unchanged.
             HW(pos).Copy(myWale, False)
 
-            Dim parsed As Boolean = myWale.JackFromDataBaseString("~", MyVersion, fileloc, Project3D.GeneralInfo)
-            If (parsed) Then
+            If (myWale.JackFromDataBaseString("~", MyVersion, fileloc, Project3D.GeneralInfo)) Then
                 myWale.Copy(HW(pos), False)
                 UpdateFRM(HW(pos))
             End If
