@@ -32,7 +32,7 @@ Partial Module MOD_Wales3D
                     Dim fpTH As WalerFixityHelper = fixPT(cnt)
                     Dim N_RESET As New List(Of Integer)
                     N_RESET.Add(fpTH.N_SP)
-                    If fpTH.n_SP_common.Count > 0 Then N_RESET.AddRange(fpTH.N_SP_Common)
+                    N_RESET.AddRange(fpTH.n_SP_common)
                     For Each i As Integer In N_RESET
                     Select Case fpTH.typ3
                         Case 0 'STRUT
