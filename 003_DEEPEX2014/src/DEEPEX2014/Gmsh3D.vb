@@ -559,6 +559,7 @@ Public Class Gmsh3D
 
     Public Sub outMesh(ByRef url As String)
 
+        Dim inv As IFormatProvider = System.Globalization.CultureInfo.InvariantCulture
         Using outputfile As New IO.StreamWriter(url)
 
             ' With the OpenCASCADE kernel, the BooleanFragments and Box commands below become
@@ -572,7 +573,7 @@ Public Class Gmsh3D
             ' steps below see all of them.
             If IgnoreBox = False Then
                 outputfile.WriteLine("//Create box volume:")
-                outputfile.WriteLine("Box(1) = {" & Convert.ToString(xi, System.Globalization.CultureInfo.InvariantCulture) & ", " & Convert.ToString(yi, System.Globalization.CultureInfo.InvariantCulture) & ", " & Convert.ToString(zi, System.Globalization.CultureInfo.InvariantCulture) & ", " & Convert.ToString(xf - xi, System.Globalization.CultureInfo.InvariantCulture) & ", " & Convert.ToString(yf - yi, System.Globalization.CultureInfo.InvariantCulture) & ", " & Convert.ToString(zf - zi, System.Globalization.CultureInfo.InvariantCulture) & "};")
+                outputfile.WriteLine("Box(1) = {" & xi.ToString(inv) & ", " & yi.ToString(inv) & ", " & zi.ToString(inv) & ", " & (xf - xi).ToString(inv) & ", " & (yf - yi).ToString(inv) & ", " & (zf - zi).ToString(inv) & "};")
             End If
 
             outputfile.WriteLine("//combine")
@@ -671,7 +672,7 @@ Public Class Gmsh3D
                 ' With no refinement fields, a constant MathEval field gives every element the
                 ' size lsoil.
                 outputfile.WriteLine(" Field[1] = MathEval;")
-                outputfile.WriteLine("Field[1].F =""" & Convert.ToString(lsoil, System.Globalization.CultureInfo.InvariantCulture) & """;")
+                outputfile.WriteLine("Field[1].F =""" & lsoil.ToString(inv) & """;")
                 outputfile.WriteLine("Background Field = " & 1 & ";")
                 outputfile.WriteLine("Mesh.CharacteristicLengthExtendFromBoundary = 0;")
                 outputfile.WriteLine("Mesh.CharacteristicLengthFromPoints = 0;")
@@ -719,10 +720,10 @@ Public Class Gmsh3D
         Next
     End Sub
     Public Sub outPoints(outputfile)
-
+        Dim inv As IFormatProvider = System.Globalization.CultureInfo.InvariantCulture
         For i = 0 To points.Count - 1
 
-            outputfile.WriteLine("Point(" & points(i).id + 1 & ") = {" & Convert.ToString(points(i).x, System.Globalization.CultureInfo.InvariantCulture) & ", " & Convert.ToString(points(i).y, System.Globalization.CultureInfo.InvariantCulture) & ", " & Convert.ToString(points(i).z, System.Globalization.CultureInfo.InvariantCulture) & ", " & 4 & "};")
+            outputfile.WriteLine("Point(" & points(i).id + 1 & ") = {" & points(i).x.ToString(inv) & ", " & points(i).y.ToString(inv) & ", " & points(i).z.ToString(inv) & ", " & 4 & "};")
         Next
 
     End Sub
