@@ -1,6 +1,13 @@
 Namespace DEEPEX2014
 Partial Module MOD_TiltMeter
 
+    ''' <summary>
+    ''' An empty RAW reads as 0; any other RAW converts as CDbl does, with the current culture.
+    ''' </summary>
+    Private Function RawOrZero(raw As String) As Double
+        If raw <> "" Then Return CDbl(raw)
+        Return 0
+    End Function
 
     Partial Public Class SensorCollection
 
@@ -214,8 +221,7 @@ Partial Module MOD_TiltMeter
         ''' culture and throws InvalidCastException if the text is not numeric.
         ''' </summary>
         Public Function ProcessSensorRawValue(ByRef myread As SensorCompleteReading, ByRef iREAD As Integer, ByRef MySens As SensorChannel) As Double
-            Dim dVal As Double = 0
-            If myread.READ(iREAD).RAW <> "" Then dVal = myread.READ(iREAD).RAW
+            Dim dVal As Double = RawOrZero(myread.READ(iREAD).RAW)
             If MySens.UseConversionFactor Then
                 Select Case MySens.ConversionTypeEquation
                     Case 0
@@ -290,8 +296,7 @@ Partial Module MOD_TiltMeter
                 ' together with the equation type. As in ProcessSensorRawValue, an empty RAW
                 ' counts as 0.
                 If Sensors(ind).UseConversionFactor Then
-                    Dim mydblval As Double = 0
-                    If Me.Readings(INITRDG).READ(ind).RAW <> "" Then mydblval = CDbl(Me.Readings(INITRDG).READ(ind).RAW)
+                    Dim mydblval As Double = RawOrZero(Me.Readings(INITRDG).READ(ind).RAW)
                     Me.Readings(INITRDG).READ(ind).VALUE = Me.Sensors(ind).ProcessThermistorOhmResistance(mydblval, Me.Sensors(ind).ConversionTypeEquation)
                 Else
                     Me.Readings(INITRDG).READ(ind).VALUE = Me.ProcessSensorRawValue(Me.Readings(INITRDG), ind, Me.Sensors(ind))
@@ -306,8 +311,7 @@ Partial Module MOD_TiltMeter
 
                     If Me.Sensors(ind).UseConversionFactor Then
                         For j As Integer = INITRDG + 1 To Me.Readings.Count - 1
-                            Dim mydblval As Double = 0
-                            If Me.Readings(j).READ(ind).RAW <> "" Then mydblval = CDbl(Me.Readings(j).READ(ind).RAW)
+                            Dim mydblval As Double = RawOrZero(Me.Readings(j).READ(ind).RAW)
                             Me.Readings(j).READ(ind).VALUE = Me.Sensors(ind).ProcessThermistorOhmResistance(mydblval, Me.Sensors(ind).ConversionTypeEquation)
                             Me.Readings(j).READ(ind).DELTA = Me.Readings(j).READ(ind).VALUE - INIVAL
                         Next
@@ -410,8 +414,7 @@ Partial Module MOD_TiltMeter
             For i As Integer = 0 To iyIndex.Count - 1
                 ind = iyIndex(i)
                 If Sensors(ind).UseConversionFactor Then
-                    Dim mydblval As Double = 0
-                    If Me.Readings(INITRDG).READ(ind).RAW <> "" Then mydblval = CDbl(Me.Readings(INITRDG).READ(ind).RAW)
+                    Dim mydblval As Double = RawOrZero(Me.Readings(INITRDG).READ(ind).RAW)
                     Me.Readings(INITRDG).READ(ind).VALUE = Me.Sensors(ind).ProcessThermistorOhmResistance(mydblval, Me.Sensors(ind).ConversionTypeEquation)
                 Else
                     Me.Readings(INITRDG).READ(ind).VALUE = Me.ProcessSensorRawValue(Me.Readings(INITRDG), ind, Me.Sensors(ind))
@@ -426,8 +429,7 @@ Partial Module MOD_TiltMeter
 
                     If Me.Sensors(ind).UseConversionFactor Then
                         For j As Integer = INITRDG + 1 To Me.Readings.Count - 1
-                            Dim mydblval As Double = 0
-                            If Me.Readings(j).READ(ind).RAW <> "" Then mydblval = CDbl(Me.Readings(j).READ(ind).RAW)
+                            Dim mydblval As Double = RawOrZero(Me.Readings(j).READ(ind).RAW)
                             Me.Readings(j).READ(ind).VALUE = Me.Sensors(ind).ProcessThermistorOhmResistance(mydblval, Me.Sensors(ind).ConversionTypeEquation)
                             Me.Readings(j).READ(ind).DELTA = Me.Readings(j).READ(ind).VALUE - INIVAL
                         Next
@@ -536,8 +538,7 @@ Partial Module MOD_TiltMeter
             For i As Integer = 0 To iyIndex.Count - 1
                 ind = iyIndex(i)
                 If Sensors(ind).UseConversionFactor Then
-                    Dim mydblval As Double = 0
-                    If Me.Readings(INITRDG).READ(ind).RAW <> "" Then mydblval = CDbl(Me.Readings(INITRDG).READ(ind).RAW)
+                    Dim mydblval As Double = RawOrZero(Me.Readings(INITRDG).READ(ind).RAW)
                     Me.Readings(INITRDG).READ(ind).VALUE = Me.Sensors(ind).ProcessThermistorOhmResistance(mydblval, Me.Sensors(ind).ConversionTypeEquation)
                 Else
                     Me.Readings(INITRDG).READ(ind).VALUE = Me.ProcessSensorRawValue(Me.Readings(INITRDG), ind, Me.Sensors(ind))
@@ -552,8 +553,7 @@ Partial Module MOD_TiltMeter
 
                     If Me.Sensors(ind).UseConversionFactor Then
                         For j As Integer = INITRDG + 1 To Me.Readings.Count - 1
-                            Dim mydblval As Double = 0
-                            If Me.Readings(j).READ(ind).RAW <> "" Then mydblval = CDbl(Me.Readings(j).READ(ind).RAW)
+                            Dim mydblval As Double = RawOrZero(Me.Readings(j).READ(ind).RAW)
                             Me.Readings(j).READ(ind).VALUE = Me.Sensors(ind).ProcessThermistorOhmResistance(mydblval, Me.Sensors(ind).ConversionTypeEquation)
                             Me.Readings(j).READ(ind).DELTA = Me.Readings(j).READ(ind).VALUE - INIVAL
                         Next
