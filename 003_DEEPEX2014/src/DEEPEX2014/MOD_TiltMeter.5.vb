@@ -89,8 +89,7 @@ Partial Module MOD_TiltMeter
                 ' number.
                 If Me.Sensors(Si).UseConversionFactor Then
                     ' using ohm resistance with user equation
-                    Dim ohm As Double = 0
-                    If Me.Readings(CI).READ(Si).RAW <> "" Then ohm = CDbl(Me.Readings(CI).READ(Si).RAW)
+                    Dim ohm As Double = RawOrZero(Me.Readings(CI).READ(Si).RAW)
                     Me.Readings(CI).READ(Si).VALUE = Me.Sensors(Si).ProcessThermistorOhmResistance _
                                                                   (ohm, Me.Sensors(Si).ConversionTypeEquation)
                 Else
@@ -114,8 +113,7 @@ Partial Module MOD_TiltMeter
                     If Me.Sensors(Si).UseConversionFactor Then
                         ' using ohm resistance with user equation
                         For i = CI + 1 To Me.Readings.Count - 1
-                            Dim ohm As Double = 0
-                            If Me.Readings(i).READ(Si).RAW <> "" Then ohm = CDbl(Me.Readings(i).READ(Si).RAW)
+                            Dim ohm As Double = RawOrZero(Me.Readings(i).READ(Si).RAW)
                             Me.Readings(i).READ(Si).VALUE = Me.Sensors(Si).ProcessThermistorOhmResistance _
                                     (ohm, Me.Sensors(Si).ConversionTypeEquation)
                             ' DELTA is measured against the custom initial value when one is set,
@@ -245,8 +243,7 @@ Partial Module MOD_TiltMeter
                 Dim tempStoredInitialValue As Double
                 If Me.Sensors(Si).UseConversionFactor Then
                     ' using ohm resistance with user equation
-                    Dim ohm As Double = 0
-                    If Me.Readings(CI).READ(Si).RAW <> "" Then ohm = CDbl(Me.Readings(CI).READ(Si).RAW)
+                    Dim ohm As Double = RawOrZero(Me.Readings(CI).READ(Si).RAW)
                     Me.Readings(CI).READ(Si).VALUE = Me.Sensors(Si).ProcessThermistorOhmResistance _
                                                                   (ohm, Me.Sensors(Si).ConversionTypeEquation)
                 Else
@@ -267,8 +264,7 @@ Partial Module MOD_TiltMeter
                     If Me.Sensors(Si).UseConversionFactor Then
                         ' using ohm resistance with user equation
                         For i = CI + 1 To Me.Readings.Count - 1
-                            Dim ohm As Double = 0
-                            If Me.Readings(i).READ(Si).RAW <> "" Then ohm = CDbl(Me.Readings(i).READ(Si).RAW)
+                            Dim ohm As Double = RawOrZero(Me.Readings(i).READ(Si).RAW)
                             Me.Readings(i).READ(Si).VALUE = Me.Sensors(Si).ProcessThermistorOhmResistance _
                                     (ohm, Me.Sensors(Si).ConversionTypeEquation)
                             Me.Readings(i).READ(Si).DELTA = Me.Readings(i).READ(Si).VALUE - tempStoredInitialValue
@@ -388,8 +384,7 @@ Partial Module MOD_TiltMeter
                 Dim tempStoredInitialValue As Double
                 If Me.Sensors(Si).UseConversionFactor Then
                     ' using ohm resistance with user equation
-                    Dim ohm As Double = 0
-                    If Me.Readings(CI).READ(Si).RAW <> "" Then ohm = CDbl(Me.Readings(CI).READ(Si).RAW)
+                    Dim ohm As Double = RawOrZero(Me.Readings(CI).READ(Si).RAW)
                     Me.Readings(CI).READ(Si).VALUE = Me.Sensors(Si).ProcessThermistorOhmResistance _
                                                                   (ohm, Me.Sensors(Si).ConversionTypeEquation)
                 Else
@@ -410,8 +405,7 @@ Partial Module MOD_TiltMeter
                     If Me.Sensors(Si).UseConversionFactor Then
                         ' using ohm resistance with user equation
                         For i = CI + 1 To Me.Readings.Count - 1
-                            Dim ohm As Double = 0
-                            If Me.Readings(i).READ(Si).RAW <> "" Then ohm = CDbl(Me.Readings(i).READ(Si).RAW)
+                            Dim ohm As Double = RawOrZero(Me.Readings(i).READ(Si).RAW)
                             Me.Readings(i).READ(Si).VALUE = Me.Sensors(Si).ProcessThermistorOhmResistance _
                                     (ohm, Me.Sensors(Si).ConversionTypeEquation)
                             Me.Readings(i).READ(Si).DELTA = Me.Readings(i).READ(Si).VALUE - tempStoredInitialValue
@@ -551,8 +545,7 @@ Partial Module MOD_TiltMeter
                 Dim tempStoredInitialValue As Double
                 If Me.Sensors(Si).UseConversionFactor Then
                     ' using ohm resistance with user equation
-                    Dim ohm As Double = 0
-                    If Me.Readings(CI).READ(Si).RAW <> "" Then ohm = CDbl(Me.Readings(CI).READ(Si).RAW)
+                    Dim ohm As Double = RawOrZero(Me.Readings(CI).READ(Si).RAW)
                     Me.Readings(CI).READ(Si).VALUE = Me.Sensors(Si).ProcessThermistorOhmResistance _
                                                                   (ohm, Me.Sensors(Si).ConversionTypeEquation)
                 Else
@@ -573,8 +566,7 @@ Partial Module MOD_TiltMeter
                     If Me.Sensors(Si).UseConversionFactor Then
                         ' using ohm resistance with user equation
                         For i = CI + 1 To Me.Readings.Count - 1
-                            Dim ohm As Double = 0
-                            If Me.Readings(i).READ(Si).RAW <> "" Then ohm = CDbl(Me.Readings(i).READ(Si).RAW)
+                            Dim ohm As Double = RawOrZero(Me.Readings(i).READ(Si).RAW)
                             Me.Readings(i).READ(Si).VALUE = Me.Sensors(Si).ProcessThermistorOhmResistance _
                                     (ohm, Me.Sensors(Si).ConversionTypeEquation)
                             Me.Readings(i).READ(Si).DELTA = Me.Readings(i).READ(Si).VALUE - tempStoredInitialValue
