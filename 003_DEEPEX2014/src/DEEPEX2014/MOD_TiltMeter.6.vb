@@ -562,8 +562,7 @@ Partial Module MOD_TiltMeter
                 CurrentIndex = ListOfIndexZero(ListPosition)
                 If Me.Sensors(CurrentIndex).UseConversionFactor Then
                     'if using conversion factorr, then process readings using factor function
-                    Dim rawResistanceValue As Double = 0
-                    If Me.Readings(FirstIndex).READ(CurrentIndex).RAW <> "" Then rawResistanceValue = Me.Readings(FirstIndex).READ(CurrentIndex).RAW
+                    Dim rawResistanceValue As Double = RawOrZero(Me.Readings(FirstIndex).READ(CurrentIndex).RAW)
                     Me.Readings(FirstIndex).READ(CurrentIndex).VALUE = Me.Sensors(CurrentIndex).ProcessThermistorOhmResistance(rawResistanceValue, Me.Sensors(CurrentIndex).ConversionTypeEquation)
                 Else
                     Readings(FirstIndex).READ(CurrentIndex).VALUE = Me.ProcessSensorRawValue(Me.Readings(FirstIndex), CurrentIndex, Me.Sensors(CurrentIndex))
@@ -577,8 +576,7 @@ Partial Module MOD_TiltMeter
                 If Me.Readings.Count > FirstIndex + 1 Then
                     If Me.Sensors(CurrentIndex).UseConversionFactor Then
                         For I = FirstIndex + 1 To Me.Readings.Count - 1
-                            Dim rawResistanceValue As Double = 0
-                            If Me.Readings(I).READ(CurrentIndex).RAW <> "" Then rawResistanceValue = Me.Readings(I).READ(CurrentIndex).RAW
+                            Dim rawResistanceValue As Double = RawOrZero(Me.Readings(I).READ(CurrentIndex).RAW)
                             Me.Readings(I).READ(CurrentIndex).VALUE = Me.Sensors(CurrentIndex).ProcessThermistorOhmResistance(rawResistanceValue, Me.Sensors(CurrentIndex).ConversionTypeEquation)
                             Me.Readings(I).READ(CurrentIndex).DELTA = Me.Readings(I).READ(CurrentIndex).VALUE - LocalInitValue
                         Next
