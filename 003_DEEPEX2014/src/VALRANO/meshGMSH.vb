@@ -1057,9 +1057,6 @@ Public Class meshGMSH
         ' marks a dropped node.
         Dim nodetrans(meshpointsTemp.Count) As Double, nodecounter As Integer
         Dim inGravitywall As Boolean
-        Dim xa As Double, ya As Double
-        Dim xb As Double, yb As Double
-        Dim xc As Double, yc As Double
         Dim totallengthunderOld As Double
         Dim totallengthunderNew As Double
 
@@ -1100,24 +1097,18 @@ Public Class meshGMSH
                     meshpoints.Add(meshpointsTemp(meshtriangles(meshtriangles.Count - 1).node1 - 1).clone)
                     nodetrans(meshtriangles(meshtriangles.Count - 1).node1) = nodecounter
                     nodecounter = nodecounter + 1
-                    xa = meshpointsTemp(meshtriangles(meshtriangles.Count - 1).node1 - 1).x
-                    ya = meshpointsTemp(meshtriangles(meshtriangles.Count - 1).node1 - 1).y
                 End If
 
                 If nodetrans(meshtriangles(meshtriangles.Count - 1).node2) = 0 Then
                     meshpoints.Add(meshpointsTemp(meshtriangles(meshtriangles.Count - 1).node2 - 1).clone)
                     nodetrans(meshtriangles(meshtriangles.Count - 1).node2) = nodecounter
                     nodecounter = nodecounter + 1
-                    xb = meshpointsTemp(meshtriangles(meshtriangles.Count - 1).node2 - 1).x
-                    yb = meshpointsTemp(meshtriangles(meshtriangles.Count - 1).node2 - 1).y
 
                 End If
                 If nodetrans(meshtriangles(meshtriangles.Count - 1).node3) = 0 Then
                     meshpoints.Add(meshpointsTemp(meshtriangles(meshtriangles.Count - 1).node3 - 1).clone)
                     nodetrans(meshtriangles(meshtriangles.Count - 1).node3) = nodecounter
                     nodecounter = nodecounter + 1
-                    xc = meshpointsTemp(meshtriangles(meshtriangles.Count - 1).node3 - 1).x
-                    yc = meshpointsTemp(meshtriangles(meshtriangles.Count - 1).node3 - 1).y
                 End If
                 ' Triangle node numbers switch to the new numbering, so they index the kept nodes
                 ' from 1.
