@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports DEEPEX2014
 
 ''' <summary>
@@ -7,14 +6,9 @@ Imports DEEPEX2014
 ''' (FormHandlersTests).
 ''' </summary>
 Public Class Mends96ETests
-    Private Const BF As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
 
     Public Sub New()
         Dim start As New FormHandlersTests()
-    End Sub
-
-    Private Shared Sub Click(c As Object)
-        GetType(Control).GetMethod("OnClick", BF).Invoke(c, {EventArgs.Empty})
     End Sub
 
     <Fact>
@@ -28,7 +22,7 @@ Public Class Mends96ETests
                 For i = g.Rows.Count - 1 To 0 Step -1
                     If Not g.Rows(i).IsNewRow Then g.Rows.RemoveAt(i)
                 Next
-                Click(FormHandlersTests.M(f, "BTNOk"))
+                FormHandlersTests.Click(FormHandlersTests.M(f, "BTNOk"))
             End Sub, args)
         Dim S = CType(args(0), MOD_HydraulicStruts.StrutCapacityEnvelopeProfile)
         Assert.Empty(S.P)
@@ -44,7 +38,7 @@ Public Class Mends96ETests
             Sub(f)
                 Dim g = CType(FormHandlersTests.M(f, "DGV"), DataGridView)
                 rows = g.Rows.Cast(Of DataGridViewRow)().Count(Function(r) Not r.IsNewRow)
-                Click(FormHandlersTests.M(f, "BTNCancel"))
+                FormHandlersTests.Click(FormHandlersTests.M(f, "BTNCancel"))
             End Sub, args)
         Assert.Equal(0, rows)
     End Sub
@@ -79,12 +73,8 @@ Public Class Mends96ETests
         FormHandlersTests.OpenDialog("FRM_HydraulicStruts",
             Sub(f)
                 Dim t = CType(FormHandlersTests.M(f, "TXT_Lhydraulics"), Control)
-                t.Text = "2.5"
-                Dim e As New System.ComponentModel.CancelEventArgs
-                GetType(Control).GetMethod("OnValidating", BF).Invoke(t, {e})
-                valid = Not e.Cancel
-                If valid Then GetType(Control).GetMethod("OnValidated", BF).Invoke(t, {EventArgs.Empty})
-                Click(FormHandlersTests.M(f, "BTNOk"))
+                valid = FormHandlersTests.Enter(t, "2.5")
+                FormHandlersTests.Click(FormHandlersTests.M(f, "BTNOk"))
             End Sub, 0)
         Assert.True(valid)
         Assert.Equal(1, P3.HydraulicStruts.Count)
