@@ -188,22 +188,27 @@ Public Class FRM_SlabsMultiReinforcement
         Catch ex As Exception
             ' The cell is set back to the value the section still holds.
             Try
-                Select Case iC
-                    Case 0
-                        DGV_TOP.Item(iC, iR).Value = SL.RStop(iR).C.ToString
-                    Case 1
-                        DGV_TOP.Item(iC, iR).Value = CStr(SL.RStop(iR).R.Name)
-                    Case 2
-                        DGV_TOP.Item(iC, iR).Value = SL.RStop(iR).N.ToString
-                    Case 3
-                        DGV_TOP.Item(iC, iR).Value = SL.RStop(iR).Ast.ToString
-                End Select
+                ShowLayerCell(DGV_TOP, SL.RStop(iR), iC, iR)
             Catch ex2 As Exception
             End Try
         End Try
 
     End Sub
 
+
+    ''' <summary>Shows in cell (iC, iR) of G the value layer L holds.</summary>
+    Private Shared Sub ShowLayerCell(G As DataGridView, L As ReinforcementSet, iC As Integer, iR As Integer)
+        Select Case iC
+            Case 0
+                G.Item(iC, iR).Value = L.C.ToString
+            Case 1
+                G.Item(iC, iR).Value = CStr(L.R.Name)
+            Case 2
+                G.Item(iC, iR).Value = L.N.ToString
+            Case 3
+                G.Item(iC, iR).Value = L.Ast.ToString
+        End Select
+    End Sub
 
     Private Sub DGR_DataError(sender As Object, e As DataGridViewDataErrorEventArgs) Handles DGV_TOP.DataError, DGV_BOT.DataError
     End Sub
@@ -263,16 +268,7 @@ Public Class FRM_SlabsMultiReinforcement
         Catch ex As Exception
             ' The cell is set back to the value the section still holds.
             Try
-                Select Case iC
-                    Case 0
-                        DGV_BOT.Item(iC, iR).Value = SL.RSbot(iR).C.ToString
-                    Case 1
-                        DGV_BOT.Item(iC, iR).Value = CStr(SL.RSbot(iR).R.Name)
-                    Case 2
-                        DGV_BOT.Item(iC, iR).Value = SL.RSbot(iR).N.ToString
-                    Case 3
-                        DGV_BOT.Item(iC, iR).Value = SL.RSbot(iR).Ast.ToString
-                End Select
+                ShowLayerCell(DGV_BOT, SL.RSbot(iR), iC, iR)
             Catch ex2 As Exception
             End Try
         End Try
