@@ -47,12 +47,11 @@ Public NotInheritable Class FRM_RedesignOptions
             CBX_WLmax.Text = R1.WL_MaxBar.Name
             CBX_WLmin.Text = R1.WL_MinBar.Name
             TXT_RED_Dminus.Text = R1.WL_SP_Dminus
-            ' The rebar lists are filled using the size standard of ModMain.nDesignSection, not
-            ' that of nSectionCur.
-            MOD_Concrete.UploadARebarCBX(CBX_WLmax, Rebars, Project3D.DesignSections(ModMain.nDesignSection).SizeStandard, 0)
-            MOD_Concrete.UploadARebarCBX(CBX_WLmin, Rebars, Project3D.DesignSections(ModMain.nDesignSection).SizeStandard, 0)
-            MOD_Concrete.UploadARebarCBX(CBX_RSL_MAX, MOD_Concrete.Rebars, Project3D.DesignSections(ModMain.nDesignSection).SizeStandard, 0)
-            MOD_Concrete.UploadARebarCBX(CBX_RSL_MIN, MOD_Concrete.Rebars, Project3D.DesignSections(ModMain.nDesignSection).SizeStandard, 0)
+            ' The rebar lists are filled using the size standard of nSectionCur.
+            MOD_Concrete.UploadARebarCBX(CBX_WLmax, Rebars, Project3D.DesignSections(nSectionCur).SizeStandard, 0)
+            MOD_Concrete.UploadARebarCBX(CBX_WLmin, Rebars, Project3D.DesignSections(nSectionCur).SizeStandard, 0)
+            MOD_Concrete.UploadARebarCBX(CBX_RSL_MAX, MOD_Concrete.Rebars, Project3D.DesignSections(nSectionCur).SizeStandard, 0)
+            MOD_Concrete.UploadARebarCBX(CBX_RSL_MIN, MOD_Concrete.Rebars, Project3D.DesignSections(nSectionCur).SizeStandard, 0)
         Catch ex As Exception
         End Try
         ' Unit labels are set outside the Try so they still appear when loading fails.
@@ -83,12 +82,15 @@ Public NotInheritable Class FRM_RedesignOptions
             Dim nSec0 As Integer
             Dim nnSection As Integer
             Try
+                ' Read every value into a spare copy first, so bad text stops before any section
+                ' changes.
+                Dim RTrial As New DEEP_Redesign
+                Get_RedesignValues(RTrial)
                 If Not CHK_ApplyToAll.Checked Then
                     Get_RedesignValues(Project3D.DesignSections(nSectionCur).DEEP_RED)
                 Else
-                    ' Every index from 0 to the upper bound gets the same values. An exception in
-                    ' any section ends the loop silently, so earlier sections keep the new values
-                    ' and later ones keep their old ones.
+                    ' Every index from 0 to the upper bound gets the same values. Bad text is
+                    ' caught by the spare copy above, before any section changes.
                     nnSection = Project3D.DesignSections.GetUpperBound(0)
                     For nSec0 = 0 To nnSection
 
@@ -96,6 +98,7 @@ Public NotInheritable Class FRM_RedesignOptions
                     Next
                 End If
             Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.OkOnly, MyProgName & ": Invalid Value")
             End Try
 
         End If
@@ -228,14 +231,14 @@ Public NotInheritable Class FRM_RedesignOptions
     ''' non-numeric and negative input is rejected; zero is accepted.
     ''' </summary>
     Private Sub ValidatePositiveNumber(ByVal sender As Object)
-        Dim nX As System.Int64
+        Dim nX As Double
         Dim ErrMsg As String
         ' Make sure the box is not empty. 
         If sender.Text.Length = 0 Then
             Throw New System.Exception("This is a required field")
         End If
 
-        ' Try to convert the value to an integer. 
+        ' Try to convert the value to a number. 
         Dim X As String
         Dim bIsNumber As Boolean
         X = sender.Text
