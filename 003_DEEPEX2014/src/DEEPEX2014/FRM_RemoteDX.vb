@@ -286,10 +286,13 @@ Public Class FRM_RemoteDX
     End Sub
 
     ''' <summary>
-    ''' This handler runs on a mouse click on the combo, not on a text change.
+    ''' This handler runs when the user edits the text in the combo.
     ''' </summary>
-    Private Sub TXT_UserName_TextChanged(sender As Object, e As EventArgs) Handles ComB_UserName.MouseClick
+    Private Sub TXT_UserName_TextChanged(sender As Object, e As EventArgs) Handles ComB_UserName.TextUpdate
+        ' Writing the name into the combo's list selects all its text, so the caret is put back.
+        Dim caret As Integer = ComB_UserName.SelectionStart
         updateusers()
+        ComB_UserName.Select(caret, 0)
     End Sub
 
     Private Sub TXT_ActCode_TextChanged(sender As Object, e As EventArgs) Handles TXT_ActCode.TextChanged
@@ -350,7 +353,7 @@ Public Class FRM_RemoteDX
                     ComB_UserName.Text = Usernames(indexselection)
                     TXT_Pass.Text = Passwords(indexselection)
                     TXT_ActCode.Text = ActivCodes(indexselection)
-                ElseIf indexselection > 1 Then
+                ElseIf indexselection >= 1 Then
                     ComB_UserName.Items.RemoveAt(indexselection)
                     Passwords.RemoveAt(indexselection)
                     Usernames.RemoveAt(indexselection)
