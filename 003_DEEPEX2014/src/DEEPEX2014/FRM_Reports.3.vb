@@ -98,7 +98,9 @@ Partial Public Class FRM_Reports
             'update the drawings listbox
             txtReportLogo.Text = template.logoFile
             'refresh the picture
+            Dim oldLogo As Image = imgReportLogo.Image
             imgReportLogo.Image = Image.FromFile(reportLogoDirectory & template.logoFile)
+            If oldLogo IsNot Nothing Then oldLogo.Dispose()
         Catch ex As Exception
             ' If the saved logo cannot be loaded, the template is switched to logoDefault.jpg so
             ' the text box and the stored name agree.
@@ -107,7 +109,9 @@ Partial Public Class FRM_Reports
 
                 txtReportLogo.Text = template.logoFile
                 'refresh the picture
+                Dim oldDefaultLogo As Image = imgReportLogo.Image
                 imgReportLogo.Image = Image.FromFile(reportLogoDirectory & template.logoFile)
+                If oldDefaultLogo IsNot Nothing Then oldDefaultLogo.Dispose()
             Catch ex1 As Exception
             End Try
         End Try
@@ -177,9 +181,9 @@ Partial Public Class FRM_Reports
 
 
         Catch ex As Exception
-            ' Failure is reported only by this message box; the function returns True either way.
+            ' Failure is shown in this message box and the function then returns False.
             MsgBox(ex.ToString(), , "Error loading language strings")
-            Return True 'cancel 
+            Return False 'cancel 
         End Try
 
         Return True
