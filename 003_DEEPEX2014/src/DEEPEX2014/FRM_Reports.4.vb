@@ -282,9 +282,9 @@ Partial Public Class FRM_Reports
         ' A name typed for a file that does not exist is ignored and currentTemplate is left
         ' unchanged.
         If sel = DialogResult.OK And System.IO.File.Exists(fOpenDialog.FileName) Then
-            currentTemplate = fOpenDialog.FileName
-            lblTemplate.Text = extractFileName(currentTemplate)
             If template.load(fOpenDialog.FileName) Then
+                currentTemplate = fOpenDialog.FileName
+                lblTemplate.Text = extractFileName(currentTemplate)
                 applyTemplate(template)
 
             End If
@@ -311,6 +311,7 @@ Partial Public Class FRM_Reports
             ' The node is selected again after DoDragDrop returns, because the drag can leave a
             ' different node selected.
             reportTree.DoDragDrop(nodeToDrop, DragDropEffects.Copy)
+            nodeToDrop = Nothing
             reportTree.SelectedNode = n
         End If
     End Sub
@@ -629,9 +630,9 @@ Partial Public Class FRM_Reports
         initializeForm()
         InitFormLocale()
         If Reports.logoImage IsNot Nothing Then
-            ' FromHbitmap builds a new Bitmap, so the picture box does not share
+            ' A new Bitmap is built, so the picture box does not share
             ' Reports.logoImage.
-            imgReportLogo.Image = Image.FromHbitmap(Reports.logoImage.GetHbitmap())
+            imgReportLogo.Image = New Bitmap(Reports.logoImage)
         End If
         ' The default template is created once and then reused by later instances of the form.
         If Not defaultTemplateInitialized Then
