@@ -331,7 +331,7 @@ Partial Public Class FRM_Reports
     Private Sub brep222_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles brep222.Click
         Dim report As DevExpress.XtraReports.UI.XtraReport
         Cursor = Cursors.WaitCursor
-        report = Reports.createReportFromTemplateAllDS(template, True)
+        report = Reports.createReportFromTemplateAllDS(template, OptionIncludeWallElementsB And Not MOD_WallElements.OptionHideWallElementResutls)
         ' Stored in current_report_reference so this report's BeforePrint also reaches
         ' XtraReport1_BeforePrint.
         Me.current_report_reference = report
@@ -378,14 +378,14 @@ Partial Public Class FRM_Reports
         ' False and leaves fileName and bmp untouched.
         If result = System.Windows.Forms.DialogResult.OK And System.IO.File.Exists(fileOpen.FileName) Then
             Try
-                defaultLogoFile = extractFileName(fileOpen.FileName)
-                ' fileName is only overwritten when the caller passed a non-Nothing string.
-                If Not (fileName Is Nothing) Then fileName = defaultLogoFile
-
                 saveResult = CType(Image.FromFile(fileOpen.FileName), Bitmap)
                 If Not (saveResult Is Nothing) Then
                     bmp = saveResult
                 End If
+
+                defaultLogoFile = extractFileName(fileOpen.FileName)
+                ' fileName is only overwritten when the caller passed a non-Nothing string.
+                If Not (fileName Is Nothing) Then fileName = defaultLogoFile
 
                 ' The target path is built by plain concatenation, so reportLogoDirectory must end
                 ' with a separator: "dir\" & "logo.jpg". The string comparison is case-sensitive,
@@ -408,7 +408,9 @@ Partial Public Class FRM_Reports
         End With
         ' This runs even when the dialog was cancelled, and then it redisplays the current logo.
         ' Reports.logoImage must already be set.
-        imgReportLogo.Image = Image.FromHbitmap(Reports.logoImage.GetHbitmap)
+        Dim oldImage As Image = imgReportLogo.Image
+        imgReportLogo.Image = New Bitmap(Reports.logoImage)
+        If Not (oldImage Is Nothing) AndAlso Not (oldImage Is Reports.logoImage) Then oldImage.Dispose()
         template.logoFile = txtReportLogo.Text
     End Sub
 
