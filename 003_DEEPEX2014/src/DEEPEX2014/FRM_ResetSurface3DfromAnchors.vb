@@ -49,7 +49,7 @@ Public Class FRM_ResetSurface3DfromAnchors
         Next
 
         TXT_DELTA.Text = DefDel
-        TXT_FINAL_EL.Text = Project3D.Surfaces3D(CBX_SUR3D.SelectedIndex).Zuser(Project3D.Surfaces3D(CBX_SUR3D.SelectedIndex).Zuser.GetUpperBound(0))
+        If Project3D.Surfaces3D(CBX_SUR3D.SelectedIndex).Zuser.GetUpperBound(0) >= 0 Then TXT_FINAL_EL.Text = Project3D.Surfaces3D(CBX_SUR3D.SelectedIndex).Zuser(Project3D.Surfaces3D(CBX_SUR3D.SelectedIndex).Zuser.GetUpperBound(0))
 
         Me.ShowDialog()
 
@@ -59,13 +59,17 @@ Public Class FRM_ResetSurface3DfromAnchors
         Dim s As Integer = Me.CBX_SUR3D.SelectedIndex
         Dim wp As Integer = Me.CBX_WP.SelectedIndex
         If s >= 0 And wp >= 0 Then
-            Dim Del As Double = TXT_DELTA.Text
-            Dim FinRef As Double = TXT_FINAL_EL.Text
+            Dim Del As Double
+            Dim FinRef As Double
+            If Not Double.TryParse(TXT_DELTA.Text, Del) OrElse Not Double.TryParse(TXT_FINAL_EL.Text, FinRef) Then
+                MsgBox("Please enter valid numeric values", vbOKOnly, MyProgName & ":  Warning")
+                Exit Sub
+            End If
             With Project3D
                 Call Project3D_Utilities.Surface3Dtool.RegenFromAnchorLevelsInWallPerimeter(.WallPerimeters(wp), wp, .Anchors3D, .Surfaces3D(s), Del, FinRef, Project3D, Me.CHK_ResetAct.Checked)
             End With
+            GetVals = True
         End If
-        GetVals = True
         ' Hide rather than Close ends ShowDialog but keeps the instance, so the caller can still
         ' read GetVals.
         Me.Hide()
