@@ -81,7 +81,7 @@ Public Class FRM_ResultDiagram
     ''' call redraws the whole diagram.
     ''' </summary>
     Private Sub Call_routines123()
-        Dim g As Graphics = Me.CreateGraphics
+        Using g As Graphics = Me.CreateGraphics
         g.Clear(System.Drawing.Color.White)
         Dim dx As Integer = 40
         Dim dy As Integer = 60
@@ -96,8 +96,8 @@ Public Class FRM_ResultDiagram
         ' result graph.
         Dim stageNo As Integer = Project3D.DesignSections(nSectionCur).StageCur
 
-        Dim FontTimes1 As New Font("Times New Roman", 10, System.Drawing.FontStyle.Bold)
-        Dim FontTimes2 = New Font("Times New Roman", 10, System.Drawing.FontStyle.Regular)
+        Using FontTimes1 As New Font("Times New Roman", 10, System.Drawing.FontStyle.Bold)
+        Using FontTimes2 As New Font("Times New Roman", 10, System.Drawing.FontStyle.Regular)
         ' Only cases 8 and 10 leave the method early. Every other case also falls through to the
         ' standard result graph drawn at the end, except 15 and 16, which are excluded there.
         Select Case MyGRtype
@@ -158,8 +158,7 @@ Public Class FRM_ResultDiagram
 
             Case 15
                 Try
-                    Dim g1 As Graphics
-                    g1 = Me.CreateGraphics
+                    Using g1 As Graphics = Me.CreateGraphics
                     Dim Mysetting As MODgraphs.GraphSetting
                     Dim dxg As Integer = 60
                     Dim dyg As Integer = 40
@@ -190,14 +189,14 @@ Public Class FRM_ResultDiagram
                         Me.Height = wy1
                         Me.Width = wx1
                     End If
+                    End Using
                 Catch ex As Exception
 
                 End Try
 
             Case 16
                 Try
-                    Dim g1 As Graphics
-                    g1 = Me.CreateGraphics
+                    Using g1 As Graphics = Me.CreateGraphics
                     Dim Mysetting As MODgraphs.GraphSetting
                     Dim dxg As Integer = 60
                     Dim dyg As Integer = 40
@@ -222,13 +221,13 @@ Public Class FRM_ResultDiagram
                         Me.Height = wy1
                         Me.Width = wx1
                     End If
+                    End Using
                 Catch ex As Exception
 
                 End Try
 
             Case 17
-                Dim g1 As Graphics
-                g1 = Me.CreateGraphics
+                Using g1 As Graphics = Me.CreateGraphics
                 ' Only the wall picked by nWINDEX gets a table. Wall 1 is shown only when the
                 ' section uses a right wall.
                 If nWINDEX = 0 Then
@@ -237,14 +236,16 @@ Public Class FRM_ResultDiagram
                 If Project3D.DesignSections(nSectionCur).UseRightWall And nWINDEX = 1 Then
                     DRAW_StatisticalSummaryTable(g1, Project3D.DesignSections(nSectionCur).Staging(1).S, False, Project3D.GeneralInfo.UnitSystem, 40, 20, "For Wall: " & Project3D.DesignSections(nSectionCur).Staging(1).MyWall.Name, Project3D.DesignSections(nSectionCur), FontTimes1, FontTimes2)
                 End If
+                End Using
             Case 18
-                Dim g1 As Graphics = Me.CreateGraphics
+                Using g1 As Graphics = Me.CreateGraphics
                 If nWINDEX = 0 Then
                     DRAW_StatisticalSummaryTableStage(stageNo, g1, Project3D.DesignSections(nSectionCur).Staging(0).S, False, Project3D.GeneralInfo.UnitSystem, 40, 20, "For Wall: " & Project3D.DesignSections(nSectionCur).Staging(0).MyWall.Name, Project3D.DesignSections(nSectionCur), FontTimes1, FontTimes2)
                 End If
                 If Project3D.DesignSections(nSectionCur).UseRightWall And nWINDEX = 1 Then
                     DRAW_StatisticalSummaryTableStage(stageNo, g1, Project3D.DesignSections(nSectionCur).Staging(1).S, False, Project3D.GeneralInfo.UnitSystem, 40, 20, "For Wall: " & Project3D.DesignSections(nSectionCur).Staging(1).MyWall.Name, Project3D.DesignSections(nSectionCur), FontTimes1, FontTimes2)
                 End If
+                End Using
 
         End Select
 
@@ -263,6 +264,9 @@ Public Class FRM_ResultDiagram
             End Try
 
         End If
+        End Using
+        End Using
+        End Using
     End Sub
     ''' <summary>
     ''' The print menu opens at the click point, in the form's own coordinates.
