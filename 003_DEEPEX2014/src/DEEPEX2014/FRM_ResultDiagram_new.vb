@@ -108,6 +108,7 @@ Public Class FRM_ResultDiagram_new
         ' This draws straight onto the form. The form does not keep it, so a repaint clears it.
         Dim gabout As Drawing.Graphics = Me.CreateGraphics
         gabout.Clear(Drawing.Color.White)
+        gabout.Dispose()
 
         Dim Left_graph As Integer = 40, top_graph As Integer = 60
         ' For example, a form 600 wide and 500 high gives right_graph 560 and bottom_graph 440.
@@ -124,7 +125,7 @@ Public Class FRM_ResultDiagram_new
                     If (Project3D.DesignSections(nSectionCur).Staging(0).S(0).IsCalculated And Project3D.DesignSections(nSectionCur).Staging(0).S(0).CostIsCalculated) Then
                         ' Reserves room on the right. With right_graph 560 the plot width is 560 -
                         ' 40 - 60 = 460.
-                        Draw_TotalCostGraph_vs_STage(gabout, Project3D.DesignSections(nSectionCur).Staging(0).S, Project3D.DEEP_COST(0), right_graph - width_half - 60, bottom_graph - height_half, Left_graph, top_graph, width_half, height_half, Project3D.GeneralInfo)
+                        Draw_TotalCostGraph_vs_STage_new(picker, Project3D.DesignSections(nSectionCur).Staging(0).S, Project3D.DEEP_COST(0), right_graph - width_half - 60, bottom_graph - height_half, Left_graph, top_graph, width_half, height_half)
                     End If
                 Catch ex As Exception
                 End Try
@@ -177,6 +178,7 @@ Public Class FRM_ResultDiagram_new
                     For iwall As Integer = 0 To Nwalls
                         Draw_Clough_new(picker, 60, 40, Me.Width, Me.Height, Project3D.DesignSections(nSectionCur).Staging(iwall).S, Project3D.DesignSections(nSectionCur).ProjectInfo, True, gr, True, Drawing.Color.Red, Project3D.DesignSections(nSectionCur).MyInfo)
                     Next
+                    g.Dispose()
                 Catch ex As Exception
                 End Try
             Case 16 ''action diagram like theo
@@ -188,16 +190,19 @@ Public Class FRM_ResultDiagram_new
                         Draw_Clough(g, 60, 40, Me.Width, Me.Height, Project3D.DesignSections(nSectionCur).Staging(iwall).S, Project3D.DesignSections(nSectionCur).ProjectInfo, False, gr, True, Drawing.Color.Red, Project3D.DesignSections(nSectionCur).MyInfo,
                                      MyFontTitle, MyFontCells)
                     Next
+                    g.Dispose()
                 Catch ex As Exception
                 End Try
             ' Cases 17 and 18 have no Try, so an exception here leaves the constructor.
             Case 17 ''theo
                 Dim g As Drawing.Graphics = Me.CreateGraphics()
                 Call DRAW_StatisticalSummaryTable(g, Project3D.DesignSections(nSectionCur).Staging(wallNo).S, False, Project3D.GeneralInfo.UnitSystem, 40, 20, "For Wall: " + Project3D.DesignSections(nSectionCur).MyWall(wallNo).Name, Project3D.DesignSections(nSectionCur), MyFontTitle, MyFontCells)
+                g.Dispose()
 
             Case 18 ''table statis for stage
                 Dim g As Drawing.Graphics = Me.CreateGraphics()
                 Call DRAW_StatisticalSummaryTableStage(NStage, g, Project3D.DesignSections(nSectionCur).Staging(wallNo).S, False, Project3D.GeneralInfo.UnitSystem, 40, 20, "For Wall: " + Project3D.DesignSections(nSectionCur).MyWall(wallNo).Name, Project3D.DesignSections(nSectionCur), MyFontTitle, MyFontCells)
+                g.Dispose()
         End Select
 
         ' The diagram types 15 and 16 skip the general result graph. Every other type, including
