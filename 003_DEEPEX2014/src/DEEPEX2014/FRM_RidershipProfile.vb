@@ -20,6 +20,13 @@ Public Class FRM_RidershipProfile
     End Sub
 
     Private Sub BTNOk_Click(sender As System.Object, e As System.EventArgs) Handles BTNOk.Click
+        ' A trial read into a spare profile catches bad or too large text before the caller's profile changes.
+        Try
+            GetFRM(New MOD_SubwayOperationalCost.RidershipResponseProfile)
+        Catch ex As Exception
+            MsgBox("Please enter a number in every field.")
+            Exit Sub
+        End Try
         GetVals = True
         ' Hiding ends the modal ShowDialog, so the constructor resumes.
         Me.Hide()
