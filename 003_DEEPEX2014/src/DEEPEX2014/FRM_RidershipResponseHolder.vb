@@ -29,8 +29,7 @@ Public Class FRM_RidershipResponseHolder
         LAB_CUR5.Text = LAB_CUR1.Text
         ShowDialog()
         If GetVals = True Then
-            ' CInt and CDbl throw on empty or non-numeric text, and the exception leaves this
-            ' constructor.
+            ' The text boxes were already converted successfully when OK was pressed.
             GetFRMbasic(OP)
             o = OP.Clone
         End If
@@ -55,6 +54,12 @@ Public Class FRM_RidershipResponseHolder
         o.FareWeekly = CDbl(TXT_FareWeekly.Text)
     End Sub
     Private Sub BTNOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTNOk.Click
+        Try
+            GetFRMbasic(OP)
+        Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is OverflowException
+            MsgBox("Please enter valid numbers for the tickets and fares.", MsgBoxStyle.Exclamation)
+            Exit Sub
+        End Try
         GetVals = True
         ' Hide ends ShowDialog, so the constructor continues and reads GetVals.
         Me.Hide()
