@@ -69,7 +69,7 @@ Friend Class FRM_RoutingTransporation
                 ' If this assignment throws, the stored limit keeps its previous value.
                 MOD_3D_Project.Project3D.LimitDistanceSourcePoints = TXT_LimitingDist.Text
             Catch ex As Exception
-
+                MsgBox("The limiting distance is not a valid number; the previous value was kept.", MsgBoxStyle.Exclamation)
             End Try
             MOD_3D_Project.Project3D.LimitDistanceForSourcePoints = CHK_UseLimitingDist.Checked
 
