@@ -38,12 +38,17 @@ Public Class FRM_SOE_FOOTING_INTERACT
 
     Private Sub GetFRM(ByRef DS As DesignSection)
         DS.ConsiderSOEeffectOnFootingPiles = CHK_SOE_USE.Checked
-        ' CDbl throws on empty or non-numeric text, after the checkbox value is already stored.
-        DS.SOEfactorOnFootingPiles = CDbl(TXT_Factor.Text)
+        ' Text that is not a number (OK lets it through only with the option off) keeps the stored factor.
+        If IsNumeric(TXT_Factor.Text) Then DS.SOEfactorOnFootingPiles = CDbl(TXT_Factor.Text)
 
     End Sub
 
     Private Sub BTNOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTNOk.Click
+        If CHK_SOE_USE.Checked AndAlso Not IsNumeric(TXT_Factor.Text) Then
+            MsgBox("Enter a numeric value", MsgBoxStyle.OkOnly, MyProgName & ": Invalid Value")
+            TXT_Factor.Focus()
+            Return
+        End If
         GetVals = True
         Me.Hide()
     End Sub
