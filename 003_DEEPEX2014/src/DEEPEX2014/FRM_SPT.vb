@@ -56,6 +56,7 @@ Public Class FRM_SPT
         LAB_L3.Text = Project3D.GeneralInfo.UnitL
         Me.ShowDialog()
         If GetValues Then
+            If Project3D.SPT_Records Is Nothing Then Project3D.SPT_Records = New List(Of SPT_Record)
             If BorTemp IsNot Nothing Then
                 n = BorTemp.Count - 1
                 Project3D.SPT_Records.Clear()
@@ -154,7 +155,7 @@ Public Class FRM_SPT
             Array_RemoveItem(MyLST, N)
             BoringList.Items.RemoveAt(N)
             EnableBoxes(BorTemp)
-            If BorTemp IsNot Nothing Then
+            If BorTemp IsNot Nothing AndAlso BorTemp.Count > 0 Then
                 ' Selects the previous record, or the first one.
                 N = Math.Max(N - 1, 0)
                 BoringList.SelectedIndex = N
@@ -183,7 +184,7 @@ Public Class FRM_SPT
         nSEC = BoringList.SelectedIndex
         nR = DGV.Rows.Count
         Try
-            If nR > 1 And nRDG >= 0 And BorTemp(nSEC).DP.GetUpperBound(0) > 1 Then
+            If nR > 1 And nRDG >= 0 And BorTemp(nSEC).DP.GetUpperBound(0) > 0 Then
                 DGV.Rows.RemoveAt(nRDG)
                 GetBoringFromDG(BorTemp(nSEC), DGV)
                 SortLayerData(BorTemp(nSEC))
@@ -321,10 +322,9 @@ BadExit:
         iRow = e.Row.Index
         nSEC = BoringList.SelectedIndex
         nRow = DGV.Rows.Count
+        If DGV.AllowUserToAddRows Then nRow = nRow - 1
         ' Refuses to delete when only one row is left.
-        If nRow > 1 Then
-            DGV.Rows.RemoveAt(iRow)
-        Else
+        If nRow <= 1 Then
             e.Cancel = True
         End If
     End Sub
@@ -378,7 +378,7 @@ BadExit:
         Try
             Dim i, n As Integer
             n = DG.Rows.Count - 1
-            ReDim Preserve B.DP(n)
+            ReDim Preserve B.DP(n - 1)
             For i = 0 To n - 1
                 B.DP(i).Z = DG(0, i).Value
                 B.DP(i).SPT = DG(1, i).Value
@@ -474,6 +474,7 @@ BadExit:
         Dim i As Integer = BoringList.SelectedIndex
         ' When nothing is selected (-1), the first record is shown.
         i = Math.Max(i, 0)
+        If BorTemp Is Nothing OrElse BorTemp.Count = 0 Then Exit Sub
         UpdateSPT(BorTemp(i))
     End Sub
 
