@@ -129,6 +129,7 @@ Public Class FRM_SegmentalJoint
         O.Name = "J" & (L.Count + 1)
         L.Add(O)
         LST.Items.Add(O.Name)
+        LST.Enabled = True
         LST.SelectedIndex = LST.Items.Count - 1
         BTN_DELETE.Enabled = True
         BTN_Clone.Enabled = True
@@ -161,7 +162,7 @@ Public Class FRM_SegmentalJoint
         If L.Count = 0 Then Return
         Dim O As New SegmentalJoint(False)
         O = L(n).Clone(False)
-        O.TAG = SegmentalLining.GetNextTag
+        O.TAG = SegmentalJoint.GetNextTag
         O.Name = "J" & (L.Count + 1)
         L.Add(O)
         LST.Items.Add(O.Name)
