@@ -274,6 +274,7 @@ Partial Public Class FRM_SegmentalLining
         o.Name = "P" & (val.PANELS.Count + 1)
         val.PANELS.Add(o)
         LST.Items.Add(o.Name)
+        LST.Enabled = True
 
         LST.SelectedIndex = LST.Items.Count - 1
         BTN_DELETE.Enabled = True
@@ -364,21 +365,28 @@ Partial Public Class FRM_SegmentalLining
     End Sub
 
 
+    ' Text that is not a number is flagged, and the boxes show the stored values again.
+    Private Sub RejectNumber(sender As Object, ex As Exception)
+        If LST.SelectedIndex < 0 Then Return
+        ErrorProvider1.SetError(sender, ex.Message)
+        UpdateFRM(val.PANELS(LST.SelectedIndex))
+    End Sub
+
     Private Sub TXT_THICKNESS_Validated(sender As Object, e As EventArgs) Handles TXT_Thickness.Validated
         ErrorProvider1.SetError(sender, "")
         Try
             Dim s As Double
             Dim tag As Integer = LST.SelectedIndex
             ' The Double conversion of the text throws on empty or non-numeric input. The catch
-            ' then leaves the stored value unchanged while the box keeps the typed text. With no
+            ' then flags the box and shows the stored values again. With no
             ' template selected, tag is -1 and the indexing throws the same way. The other numeric
-            ' handlers follow this pattern.
+            ' handlers convert the same way.
             s = sender.Text
             val.PANELS(tag).T = s
 
 
         Catch ex As Exception
-
+            RejectNumber(sender, ex)
         End Try
 
 
@@ -394,8 +402,10 @@ Partial Public Class FRM_SegmentalLining
             val.PANELS(tag).r = s
 
         Catch ex As Exception
-
+            RejectNumber(sender, ex)
         End Try
+
+        UpdateSegmentDrawing()
     End Sub
 
 
@@ -409,7 +419,7 @@ Partial Public Class FRM_SegmentalLining
             val.PANELS(tag).CenterOffsetFromStart = s
 
         Catch ex As Exception
-
+            RejectNumber(sender, ex)
         End Try
     End Sub
 
@@ -426,7 +436,7 @@ Partial Public Class FRM_SegmentalLining
 
 
         Catch ex As Exception
-
+            RejectNumber(sender, ex)
         End Try
 
 
@@ -442,7 +452,7 @@ Partial Public Class FRM_SegmentalLining
             val.PANELS(tag).width = s
 
         Catch ex As Exception
-
+            RejectNumber(sender, ex)
         End Try
 
         UpdateSegmentDrawing()
@@ -457,7 +467,7 @@ Partial Public Class FRM_SegmentalLining
             val.PANELS(tag).taperAngleLeft = s
 
         Catch ex As Exception
-
+            RejectNumber(sender, ex)
         End Try
         UpdateSegmentDrawing()
     End Sub
@@ -471,7 +481,7 @@ Partial Public Class FRM_SegmentalLining
             val.PANELS(tag).taperAngleRight = s
 
         Catch ex As Exception
-
+            RejectNumber(sender, ex)
         End Try
         UpdateSegmentDrawing()
     End Sub
@@ -485,7 +495,7 @@ Partial Public Class FRM_SegmentalLining
             val.PANELS(tag).taperOffsetLeft = s
 
         Catch ex As Exception
-
+            RejectNumber(sender, ex)
         End Try
 
         UpdateSegmentDrawing()
@@ -500,7 +510,7 @@ Partial Public Class FRM_SegmentalLining
             val.PANELS(tag).taperOffsetRight = s
 
         Catch ex As Exception
-
+            RejectNumber(sender, ex)
         End Try
         UpdateSegmentDrawing()
 
@@ -516,7 +526,7 @@ Partial Public Class FRM_SegmentalLining
             val.PANELS(tag).taperLongEnd = s
 
         Catch ex As Exception
-
+            RejectNumber(sender, ex)
         End Try
         UpdateSegmentDrawing()
 
@@ -531,7 +541,7 @@ Partial Public Class FRM_SegmentalLining
             val.PANELS(tag).taperLongStart = s
 
         Catch ex As Exception
-
+            RejectNumber(sender, ex)
         End Try
         UpdateSegmentDrawing()
 
@@ -546,7 +556,7 @@ Partial Public Class FRM_SegmentalLining
             val.PANELS(tag).taperVerticalStart = s
 
         Catch ex As Exception
-
+            RejectNumber(sender, ex)
         End Try
         UpdateSegmentDrawing()
 
@@ -561,7 +571,7 @@ Partial Public Class FRM_SegmentalLining
             val.PANELS(tag).taperVerticalEnd = s
 
         Catch ex As Exception
-
+            RejectNumber(sender, ex)
         End Try
         UpdateSegmentDrawing()
 
@@ -577,7 +587,7 @@ Partial Public Class FRM_SegmentalLining
             val.PANELS(tag).RadialSlant_DEG = s
 
         Catch ex As Exception
-
+            RejectNumber(sender, ex)
         End Try
         UpdateSegmentDrawing()
 
@@ -592,7 +602,7 @@ Partial Public Class FRM_SegmentalLining
             val.PANELS(tag).RadialSland_Offset = s
 
         Catch ex As Exception
-
+            RejectNumber(sender, ex)
         End Try
         UpdateSegmentDrawing()
 
@@ -757,7 +767,10 @@ Partial Public Class FRM_SegmentalLining
         cp.SectionTag = o.TAG
         DrawDeepEX2D.DrawSegmentalLiningPositions(g, MyG, 0, 0, Project3D.GeneralInfo, cp, 0, val, Brushes.LightGray, 0, 0, val.JOINTS, val.PANELS, False)
 
+        g.Dispose()
+        Dim oldImg As Image = PBX.Image
         PBX.Image = bmpGEN
+        If oldImg IsNot Nothing Then oldImg.Dispose()
         PBX.Refresh()
 
 
@@ -808,7 +821,10 @@ Partial Public Class FRM_SegmentalLining
         ' Upward red arrow, 40 px long, near the bottom-left corner, labelled TBM.
         Draw_Arrow_FromTo(g, p.X, p.Y, p.X, p.Y - 40, "TBM", True, Color.Red, MyFontMedium, Brushes.Red)
 
+        g.Dispose()
+        Dim oldImg As Image = PBX_TOP_VIEW.Image
         PBX_TOP_VIEW.Image = bmpTOP
+        If oldImg IsNot Nothing Then oldImg.Dispose()
         PBX_TOP_VIEW.Refresh()
 
     End Sub
@@ -852,6 +868,8 @@ Partial Public Class FRM_SegmentalLining
             End If
             j = SegmentalJoint.ReturnIndexFromTag(val.JOINTS, val.PANELS(i).TAG_JOINT_LEFT)
             CBX_StartJoint.SelectedIndex = j + 1
+            UpdateJointCBX(CBX_EndJoint, val.JOINTS)
+            CBX_EndJoint.SelectedIndex = SegmentalJoint.ReturnIndexFromTag(val.JOINTS, val.PANELS(i).TAG_JOINT_RIGHT) + 1
 
         End If
 
@@ -873,6 +891,8 @@ Partial Public Class FRM_SegmentalLining
             End If
             j = SegmentalJoint.ReturnIndexFromTag(val.JOINTS, val.PANELS(i).TAG_JOINT_RIGHT)
             CBX_EndJoint.SelectedIndex = j + 1
+            UpdateJointCBX(CBX_StartJoint, val.JOINTS)
+            CBX_StartJoint.SelectedIndex = SegmentalJoint.ReturnIndexFromTag(val.JOINTS, val.PANELS(i).TAG_JOINT_LEFT) + 1
 
         End If
 
