@@ -226,7 +226,7 @@ Partial Public Class FRM_SeismicNew
         Try
             ' The button's position is relative to its group box. The offsets of the enclosing
             ' boxes are added to place the menu in form coordinates, 4 pixels right of the button.
-            myLocation.X = GRB_3C1.Location.X + sender.location.X + sender.Width + 4
+            myLocation.X = GRB2.Location.X + GRB2B.Location.X + sender.location.X + sender.Width + 4
             myLocation.Y = GRB2.Location.Y + GRB2B.Location.Y + BTN_I.Location.Y
             CNTM_Importance.Show(Me, myLocation)
 
@@ -348,7 +348,7 @@ Partial Public Class FRM_SeismicNew
         Try
             ' Same placement rule as the importance menu: sum the nested group-box offsets, then
             ' add the button's width plus a 4-pixel gap.
-            myLocation.X = GRB3C.Location.X + GRB_3C1.Location.X + sender.location.X + sender.Width + 4
+            myLocation.X = GRB3.Location.X + GRB3C.Location.X + GRB_3C1.Location.X + sender.location.X + sender.Width + 4
             myLocation.Y = GRB3.Location.Y + GRB3C.Location.Y + GRB_3C1.Location.Y + sender.Location.Y
             ContextMenuStrip1.Show(Me, myLocation)
         Catch ex As Exception
