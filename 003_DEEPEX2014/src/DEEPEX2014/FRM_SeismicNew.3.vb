@@ -168,14 +168,14 @@ Partial Public Class FRM_SeismicNew
 		If EditBoth = True Then
 			If LangNumber = 1 Then Me.Text = Me.Text + " per entrambe le paratie" Else Me.Text = Me.Text + " for Both Walls"
 
-			' Runs after Update_CalcForm, so the wall length replaces any height loaded there.
-			TXT_Hwall.Text = MOD_3D_Project.Project3D.DesignSections(DS).Staging(0).MyWall.L
+			' Runs after Update_CalcForm, so the wall length replaces the height unless a custom height is in use.
+			If Not Me.CHK_ItaManual.Checked Then TXT_Hwall.Text = MOD_3D_Project.Project3D.DesignSections(DS).Staging(0).MyWall.L
 			MyWindex = -1
 		Else
-			Me.TXT_Hwall.Text = MOD_3D_Project.Project3D.DesignSections(DS).Staging(0).MyWall.L
+			If Not Me.CHK_ItaManual.Checked Then Me.TXT_Hwall.Text = MOD_3D_Project.Project3D.DesignSections(DS).Staging(0).MyWall.L
 			If EditRight = True Then
 				If LangNumber = 1 Then Me.Text = Me.Text + " per paratia destra" Else Me.Text = Me.Text + " for 2nd Wall ONLY"
-				Me.TXT_Hwall.Text = MOD_3D_Project.Project3D.DesignSections(DS).Staging(1).MyWall.L
+				If Not Me.CHK_ItaManual.Checked Then Me.TXT_Hwall.Text = MOD_3D_Project.Project3D.DesignSections(DS).Staging(1).MyWall.L
 			End If
 			' The first-wall suffix is added only when a second wall exists.
 			If MOD_3D_Project.Project3D.DesignSections(DS).UseRightWall And Not EditRight Then
@@ -197,14 +197,15 @@ Partial Public Class FRM_SeismicNew
 		Me.IsUpdatingB = False
 		Me.ShowDialog()
 		' Values are written back only if GetValues is True once the dialog closes. An error
-		' during the write-back is swallowed, and links are still re-examined on the parent
+		' during the write-back is reported, and links are then not re-examined on the parent
 		' section.
 		If GetValues = True Then
 			Try
 				GetCalcData(MyN, EditRight, EditBoth, MOD_3D_Project.Project3D.DesignSections(DS))
+				MOD_DesignSections.ExamineAllLinks(DS, MOD_3D_Project.Project3D.DesignSections)
 			Catch ex As Exception
+				MsgBox(ex.Message, MsgBoxStyle.Exclamation)
 			End Try
-			MOD_DesignSections.ExamineAllLinks(DS, MOD_3D_Project.Project3D.DesignSections)
 
 		End If
 
@@ -238,13 +239,13 @@ Partial Public Class FRM_SeismicNew
         If EditBoth = True Then
             If LangNumber = 1 Then Me.Text = Me.Text + " per entrambe le paratie" Else Me.Text = Me.Text + " for Both Walls"
 
-            Me.TXT_Hwall.Text = DS.Staging(0).MyWall.L
+            If Not Me.CHK_ItaManual.Checked Then Me.TXT_Hwall.Text = DS.Staging(0).MyWall.L
             MyWindex = -1
         Else
-            Me.TXT_Hwall.Text = DS.Staging(0).MyWall.L
+            If Not Me.CHK_ItaManual.Checked Then Me.TXT_Hwall.Text = DS.Staging(0).MyWall.L
             If EditRight = True Then
                 If LangNumber = 1 Then Me.Text = Me.Text + " per paratia destra" Else Me.Text = Me.Text + " for 2nd Wall ONLY"
-                Me.TXT_Hwall.Text = DS.Staging(1).MyWall.L
+                If Not Me.CHK_ItaManual.Checked Then Me.TXT_Hwall.Text = DS.Staging(1).MyWall.L
             End If
             If DS.UseRightWall And Not EditRight Then
                 If LangNumber = 1 Then Me.Text = Me.Text + " per paratia sinistra" Else Me.Text = Me.Text + " for 1st Wall ONLY"
@@ -266,6 +267,7 @@ Partial Public Class FRM_SeismicNew
 			Try
 				GetCalcData(MyN, EditRight, EditBoth, DS)
 			Catch ex As Exception
+				MsgBox(ex.Message, MsgBoxStyle.Exclamation)
 			End Try
 		End If
 
