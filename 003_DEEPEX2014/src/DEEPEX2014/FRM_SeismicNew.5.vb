@@ -58,7 +58,7 @@ Partial Public Class FRM_SeismicNew
             Me.TXT_Ax.Text = CStr(System.Math.Round(ax, 3))
 
         Catch ex As Exception
-
+            MsgBox("All factors must be specified as numeric values.", vbOKOnly, "Warning: Equation Cannot be Used.")
         End Try
     End Sub
 
@@ -80,7 +80,7 @@ Partial Public Class FRM_SeismicNew
     Private Sub BTN_VmaxByAmax_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BTN_VmaxByAmax.Click
         Dim NewLocation As Point
         Try
-            NewLocation.X = GRB3C.Location.X + GRB_3C2.Location.X + sender.location.X + sender.Width + 4
+            NewLocation.X = GRB3.Location.X + GRB3C.Location.X + GRB_3C2.Location.X + sender.location.X + sender.Width + 4
             NewLocation.Y = GRB3.Location.Y + GRB3C.Location.Y + GRB_3C2.Location.Y + sender.Location.Y
             CNTM_VmaxByAmax.Show(Me, NewLocation)
         Catch ex As Exception
@@ -145,7 +145,7 @@ Partial Public Class FRM_SeismicNew
                 Throw New Exception
             End If
 
-            If Myr = 0 Then
+            If MyI = 0 Then
                 WhichText = 4
                 MyMessage = "You must specify an importance factor" & vbCrLf
                 MyMessage = MyMessage & "to use this equation."
@@ -285,7 +285,8 @@ Partial Public Class FRM_SeismicNew
         Me.LST_EQ_Code.Enabled = Me.CHK_EQ_UseCodeAx.Checked
         Me.LST_EQ_SoilClass.Enabled = Me.CHK_EQ_UseCodeAx.Checked
         Dim NS As String
-        Dim MyBeta As Double = CType(TXT_EQ_B.Text, Double)
+        Dim MyBeta As Double = 0
+        If IsNumeric(TXT_EQ_B.Text) Then MyBeta = CType(TXT_EQ_B.Text, Double)
         ' Code index 1, the Italian code, needs Beta = 1, so any other value is replaced after
         ' warning the user.
         If Me.CHK_EQ_UseCodeAx.Checked And Me.LST_EQ_Code.SelectedIndex = 1 And MyBeta <> 1 Then
