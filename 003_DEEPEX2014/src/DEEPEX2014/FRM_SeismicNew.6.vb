@@ -86,6 +86,7 @@ Partial Public Class FRM_SeismicNew
                 ' AxOut carries the 0.2 floor on bFb*aFa, so R is roughly 1/Max(bFb*aFa, 0.2).
                 ' Example: Abase 0.25, S 1.2, S_star 1, IAS0 1, aFa 0.4, bFb 0.5 gives AxOut 0.06
                 ' and R = 0.3/0.06 = 5.
+                If AxOut = 0 Then Throw New DivideByZeroException()
                 R = Math.Round(Abase * S * S_star * IAS0 / AxOut, 3)
             Catch ex As Exception
                 R = 1.0
@@ -367,8 +368,13 @@ Partial Public Class FRM_SeismicNew
         If CHK_EQ_UseCodeAx.Checked = True Then
 
 
-            AxBase = CDbl(TXT_AxBase.Text)
-            Fo = CDbl(TXT_EQ_Fo.Text)
+            Try
+                AxBase = CDbl(TXT_AxBase.Text)
+                Fo = CDbl(TXT_EQ_Fo.Text)
+            Catch ex As Exception
+                MsgBox("All factors must be specified as numeric values.", vbOKOnly, "Warning: Equation Cannot be Used.")
+                Exit Sub
+            End Try
             CurrentCode = LST_EQ_Code.SelectedIndex
 
             Select Case CurrentCode
@@ -589,6 +595,8 @@ Partial Public Class FRM_SeismicNew
     Public Sub Form_VisibleChanged(sender As Object, e As EventArgs) Handles Me.VisibleChanged
         If Me.Visible = False Then
             VoiceOffForForm = False
+        Else
+            VoiceOffForForm = True
         End If
     End Sub
 
