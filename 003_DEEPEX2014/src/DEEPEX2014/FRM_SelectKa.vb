@@ -188,7 +188,7 @@ Public Class FRM_SelectKa
 
                 ' Only the seismic curve needs radians. It does not take d or B, which is why its
                 ' legend states d=0, B=0.
-                yValsEQ(i) = MOD_Seismic.KAE_R_SHI(xVals(i) * Math.PI / 180, MyC, Ax, Ay, MySVE, VertUp)
+                yValsEQ(i) = MOD_Seismic.KAE_R_SHI(xVals(i) * Math.PI / 180, MyC * Project3D.GeneralInfo.ConvC, Ax, Ay, MySVE, VertUp)
             Next
 
             Dim tmpName As String
