@@ -237,8 +237,10 @@ Partial Public Class FRM_SensorCollection
                 ' Alert items were added in the same order as SensorAlerts, so the position of the
                 ' display string is also the position in SensorAlerts.
                 cnt = COL_ALERTS.Items.IndexOf(DGV_ALERTS(0, i).Value)
-                Dim s As String = SensorAlerts(cnt).TAG
-                o.AlertTags.Add(s)
+                If cnt >= 0 Then
+                    Dim s As String = SensorAlerts(cnt).TAG
+                    o.AlertTags.Add(s)
+                End If
             End If
 
         Next
@@ -250,6 +252,16 @@ Partial Public Class FRM_SensorCollection
     ''' is set only here, so any other way of closing counts as Cancel.
     ''' </summary>
     Private Sub BTN_Ok_Click(sender As Object, e As EventArgs) Handles BTN_Ok.Click
+        For Each t As Control In {TXT_LAT, TXT_Longitude, TBX_Xpos, TBX_Ypos, TBX_Zpos, TXT_Azimuth, TXT_Dip, TXT_Elastic_Limit_Fce, TXT_elastic_limit_pct, TXT_plastic_Limit_Fce, TXT_Plastic_Limit_PCT, TXT_Ultimate_limit_Fce, TXT_Ultimate_limit_pct}
+            Try
+                Dim _d As Double = CDbl(t.Text)
+                ErrorProvider1.SetError(t, "")
+            Catch ex As Exception
+                ErrorProvider1.SetError(t, ex.Message)
+                MsgBox(ex.Message, MsgBoxStyle.OkOnly, MyProgName & ": Invalid Value")
+                Exit Sub
+            End Try
+        Next
         GetVals = True
         Me.Hide()
     End Sub
@@ -264,13 +276,13 @@ Partial Public Class FRM_SensorCollection
     End Sub
 
     ''' <summary>
-    ''' A selection is required, but the new channel is always appended at the end rather than after
+    ''' A selection is required when channels exist, but the new channel is always appended at the end rather than after
     ''' the selected one.
     ''' </summary>
     Private Sub BTN_ADD_Click(sender As Object, e As EventArgs) Handles BTN_ADD.Click
 
         Dim _I = LST_SENSORS.SelectedIndex
-        If _I < 0 Then Exit Sub
+        If _I < 0 AndAlso LST_SENSORS.Items.Count > 0 Then Exit Sub
         Dim newChannel As New SensorChannel
         newChannel.Name = "New sensor"
         MyS.Sensors.Add(newChannel)
@@ -440,10 +452,10 @@ Partial Public Class FRM_SensorCollection
         MyS.Sensors(_I).UseConversionFactor = CHK_UseConversion.Checked
     End Sub
 
-    Private Sub CHK_CHANNEL_IsActive_CheckedChanged(sender As Object, e As EventArgs) Handles CHK_IsActive.Click
+    Private Sub CHK_CHANNEL_IsActive_CheckedChanged(sender As Object, e As EventArgs) Handles CHK_CHANNEL_IsActive.Click
         Dim _I = LST_SENSORS.SelectedIndex
         If _I < 0 Then Exit Sub
-        MyS.Sensors(_I).IsActive = CHK_UseConversion.Checked
+        MyS.Sensors(_I).IsActive = CHK_CHANNEL_IsActive.Checked
     End Sub
 
     Private Sub CHK_HAS_COORD_CheckedChanged(sender As Object, e As EventArgs) Handles CHK_HAS_COORD.CheckedChanged
