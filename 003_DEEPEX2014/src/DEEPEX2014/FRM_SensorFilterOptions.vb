@@ -78,7 +78,7 @@ Public Class FRM_SensorFilterOptions
                 ' The box shows the slider mirrored: with Minimum 0, Maximum 100 and Value 30 it
                 ' shows 70.
                 TXT_EL_MIN.Text = TRCK_EL_MIN.Maximum - TRCK_EL_MIN.Value + TRCK_EL_MIN.Minimum
-                MyViewFltrs.DepthMin = TRCK_EL_MIN.Value
+                MyViewFltrs.DepthMax = TRCK_EL_MIN.Maximum - TRCK_EL_MIN.Value + TRCK_EL_MIN.Minimum
         End Select
 
     End Sub
@@ -92,7 +92,7 @@ Public Class FRM_SensorFilterOptions
                 MyViewFltrs.ElevMax = TRCK_MAX_EL.Value
             Case 2
                 TXT_EL_MAX.Text = TRCK_MAX_EL.Maximum - TRCK_MAX_EL.Value + TRCK_MAX_EL.Minimum
-                MyViewFltrs.DepthMax = TRCK_MAX_EL.Value
+                MyViewFltrs.DepthMin = TRCK_MAX_EL.Maximum - TRCK_MAX_EL.Value + TRCK_MAX_EL.Minimum
 
         End Select
     End Sub
