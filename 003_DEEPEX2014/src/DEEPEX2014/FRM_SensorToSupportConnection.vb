@@ -155,18 +155,20 @@ Public Class FRM_SensorToSupportConnection
 
 
         ' The handlers below match LST rows to SENSOR_CONNECT by position. An entry whose sensor
-        ' is no longer on the site, or whose channel index lies outside 0 to Count-1, gets no row.
+        ' is no longer on the site shows as "Missing sensor", and one whose channel index lies
+        ' outside 0 to Count-1 shows the sensor name only, so every entry keeps its row.
         For Each k In s1.SENSOR_CONNECT
             Dim SC As SensorCollection = MOD_TiltMeter.SensorCollection.SelectSensorByTag(k.SensorTag, MySite1.Sensors)
+            Dim C As String = "Missing sensor"
             If SC IsNot Nothing Then
-                Dim C As String = SC.Name
+                C = SC.Name
                 If k.ChannelIndex >= 0 Then
                     If k.ChannelIndex <= SC.Sensors.Count - 1 Then
                         C = C & ": Channel " & SC.Sensors.Item(k.ChannelIndex).Name
-                        LST.Items.Add(C)
                     End If
                 End If
             End If
+            LST.Items.Add(C)
         Next
     End Sub
     Private Sub UpdateFRM_DS(ByRef s1 As SensorToSupportConnector, ByRef DS As MOD_DesignSectionClass.DesignSection)
@@ -223,15 +225,16 @@ Public Class FRM_SensorToSupportConnection
 
         For Each k In s1.SENSOR_CONNECT
             Dim SC As SensorCollection = MOD_TiltMeter.SensorCollection.SelectSensorByTag(k.SensorTag, MySite1.Sensors)
+            Dim C As String = "Missing sensor"
             If SC IsNot Nothing Then
-                Dim C As String = SC.Name
+                C = SC.Name
                 If k.ChannelIndex >= 0 Then
                     If k.ChannelIndex <= SC.Sensors.Count - 1 Then
                         C = C & ": Channel " & SC.Sensors.Item(k.ChannelIndex).Name
-                        LST.Items.Add(C)
                     End If
                 End If
             End If
+            LST.Items.Add(C)
         Next
     End Sub
     Private Sub UpdateSensorTreeView(ByRef T As TreeView, ByRef L As List(Of SensorCollection))
