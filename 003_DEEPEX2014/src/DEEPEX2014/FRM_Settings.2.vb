@@ -311,11 +311,17 @@ Partial Public Class FRM_Settings
             k = k + MyR.Length + 2
 
             MyR = GetTextToChar(LCheck, k, Lmax, vbNewLine, True)
-            Me.LST_Lang.SelectedIndex = CDbl(MyR) - 1
+            Me.LST_Lang.SelectedIndex = CDbl(MyR)
             k = k + MyR.Length + 2
 
             MyR = GetTextToChar(LCheck, k, Lmax, vbNewLine, True)
             L = CInt(MyR)
+            If L = 1 Then Me.RB_English.Checked = True
+            If L = 2 Then Me.RB_Metric.Checked = True
+            If L = 3 Then Me.RB_Metric1.Checked = True
+            If L = 4 Then Me.RB_Metric2.Checked = True
+            If L = 5 Then Me.RB_Metric3.Checked = True
+            If L = 6 Then Me.RB_Metric4.Checked = True
             k = k + MyR.Length + 2
 
 
