@@ -37,12 +37,12 @@ Namespace DEEPEX2014
                 i = 0
                 NewFontSize = CBX_FontSizeL.Text
                 If TOG_FontLBold.Pressed Then
-                    MyFontLarge = New Font(MyFontTemp.FontFamily.ToString, NewFontSize, System.Drawing.FontStyle.Bold)
+                    MyFontLarge = New Font(MyFontTemp.FontFamily, NewFontSize, System.Drawing.FontStyle.Bold)
                 Else
                     MyFontLarge = New Font(MyFontTemp.FontFamily, NewFontSize, System.Drawing.FontStyle.Regular)
                 End If
                 NewFontSize = CBX_FontSizeS.Text
-                MyFontSmall = New Font(MyFontSmall.FontFamily.ToString, NewFontSize, MyFontSmall.Style)
+                MyFontSmall = New Font(MyFontSmall.FontFamily, NewFontSize, MyFontSmall.Style)
             Catch ex As Exception
             End Try
             '-----------------------------------------------------
@@ -280,8 +280,8 @@ Namespace DEEPEX2014
                             ' Major grid spacing is one tenth of the view width, at least 2,
                             ' rounded to 2 places; the minor grid is half of it. Example: width 50
                             ' gives 5 and 2.5; width 12 gives 2 and 1.
-                            Project3D.DesignSections(nDesignSection).GlobalXY.MajorGridX = Math.Round(Math.Max(2, ((Project3D.DesignSections(nDesignSection).MyInfo.Right - Project3D.DesignSections(nDesignSection).MyInfo.Left) / 10)), 2)
-                            Project3D.DesignSections(nDesignSection).GlobalXY.MinorGridX = Project3D.DesignSections(nDesignSection).GlobalXY.MajorGridX / 2
+                            Project3D.DesignSections(i).GlobalXY.MajorGridX = Math.Round(Math.Max(2, ((Project3D.DesignSections(i).MyInfo.Right - Project3D.DesignSections(i).MyInfo.Left) / 10)), 2)
+                            Project3D.DesignSections(i).GlobalXY.MinorGridX = Project3D.DesignSections(i).GlobalXY.MajorGridX / 2
                         Catch ex As Exception
                         End Try
                     Next
@@ -295,8 +295,8 @@ Namespace DEEPEX2014
                     ModifyUnitsNew(0, iUnit - 1, UnitConvert, True, Project3D.DesignSections, True, Project3D)
 
                     For i = 0 To Project3D.DesignSections.GetUpperBound(0)
-                        Recheck_Stages(Project3D.DesignSections(nDesignSection).ProjectInfo, Project3D.DesignSections(nDesignSection), Project3D)
-                        Reset_RedesignParameters(Project3D.DesignSections(nDesignSection).DEEP_RED, Project3D.DesignSections(nDesignSection).MyInfo)
+                        Recheck_Stages(Project3D.DesignSections(i).ProjectInfo, Project3D.DesignSections(i), Project3D)
+                        Reset_RedesignParameters(Project3D.DesignSections(i).DEEP_RED, Project3D.DesignSections(i).MyInfo)
                     Next
 
                     Dim dGrid As Double
@@ -309,7 +309,7 @@ Namespace DEEPEX2014
                         ' Surface end points are pinned to the view edges -25 and 25 set just
                         ' below.
                         Project3D.DesignSections(i).Staging(0).S(0).SurfaceL(0).X = -25
-                        Project3D.DesignSections(i).Staging(0).S(0).SurfaceR(Project3D.DesignSections(0).Staging(0).S(0).SurfaceR.GetUpperBound(0)).X = 25
+                        Project3D.DesignSections(i).Staging(0).S(0).SurfaceR(Project3D.DesignSections(i).Staging(0).S(0).SurfaceR.GetUpperBound(0)).X = 25
                         Project3D.DesignSections(i).Staging(0).S(0).SurfaceR(0).X = 0.5
                         Project3D.DesignSections(i).ProjectInfo.Right = 25
                         Project3D.DesignSections(i).ProjectInfo.Left = -25
@@ -327,8 +327,8 @@ Namespace DEEPEX2014
                         Project3D.Borings(1).Y = 0
                         Project3D.Borings(1).MyLayers(0).EL = 100
                         Project3D.Borings(1).MyLayers(1).EL = 100
-                        Project3D.DesignSections(0).GlobalXY.MajorGridY = 5
-                        Project3D.DesignSections(0).GlobalXY.MinorGridY = 2.5
+                        Project3D.DesignSections(i).GlobalXY.MajorGridY = 5
+                        Project3D.DesignSections(i).GlobalXY.MinorGridY = 2.5
                         ' After the shift the wall top is 100, so the view runs from 110 down to
                         ' 75, whole numbers only.
                         Project3D.DesignSections(i).MyInfo.Top = Math.Round(Project3D.DesignSections(i).Staging(0).MyWall.Top + 10, 0)
