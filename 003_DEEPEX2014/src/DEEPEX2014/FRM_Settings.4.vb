@@ -364,7 +364,16 @@ Partial Public Class FRM_Settings
         If logoBitmap IsNot Nothing Then
             ' FromHbitmap builds a new Image from the GDI handle, so the PictureBox does not share
             ' the logoBitmap object.
-            PIC_LOGO.Image = System.Drawing.Image.FromHbitmap((logoBitmap.GetHbitmap()))
+            Dim hLogo As IntPtr = logoBitmap.GetHbitmap()
+            Try
+                PIC_LOGO.Image = System.Drawing.Image.FromHbitmap(hLogo)
+            Finally
+                Try
+                    DeleteObject(hLogo)
+                Catch ex As EntryPointNotFoundException
+                    ' Under Mono gdi32 maps to libgdiplus, which has no DeleteObject.
+                End Try
+            End Try
         End If
     End Sub
 
