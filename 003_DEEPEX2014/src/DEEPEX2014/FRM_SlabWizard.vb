@@ -36,9 +36,12 @@ Public Class FRM_SlabWizard
             TYPE = 1
         End If
 
-        ' Text that is not a number throws here.
-        val = TXT_L.Text
-        valQ = TXT_q.Text
+        ' Text that is not a number keeps the dialog open.
+        If Not Double.TryParse(TXT_L.Text, val) OrElse Not Double.TryParse(TXT_q.Text, valQ) Then
+            TYPE = -1
+            MessageBox.Show("Enter a valid number.")
+            Return
+        End If
 
         Me.Hide()
 
