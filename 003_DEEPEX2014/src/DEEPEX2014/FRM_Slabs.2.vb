@@ -125,9 +125,8 @@ Partial Public Class FRM_Slabs
                     Dim u As Integer = Project3D.DesignSections.GetUpperBound(0)
                     For iii As Integer = 0 To u
                         Try
-                            ' Only sections with at least two supports are checked; a section with
-                            ' one support is left untouched.
-                            If Project3D.DesignSections(iii).Supports.Count - 1 > 0 Then
+                            ' Only sections with at least one support are checked.
+                            If Project3D.DesignSections(iii).Supports.Count > 0 Then
                                 For ii = 0 To Project3D.DesignSections(iii).Supports.Count - 1
                                     If Project3D.DesignSections(iii).Supports(ii).Type = 3 Then
                                         ' Type 3 supports hold a slab index, so it is clamped to
