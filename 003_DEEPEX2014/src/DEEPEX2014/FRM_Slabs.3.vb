@@ -87,9 +87,6 @@ Partial Class FRM_Slabs
         MySL1(MyN).Fy = CDbl(CBX_fy.Text)
         MySL1(MyN).Ixx = CDbl(TXT_Ixx.Text)
         MySL1(MyN).Tf = CDbl(TXT_tf.Text)
-        ' Tw read from TXT_Bw just above is replaced here, so the stored web value is always H -
-        ' Tf using the H read at 85, e.g. H 600, Tf 200 gives Tw 400.
-        MySL1(MyN).Tw = MySL1(MyN).H - MySL1(MyN).Tf
         MySL1(MyN).W = CDbl(TXT_Wload.Text)
         ' If no radio button is checked, Type keeps its previous value.
         If RB_IsRect.Checked = True Then MySL1(MyN).Type = PanelType.Varata
@@ -101,9 +98,6 @@ Partial Class FRM_Slabs
         MySL1(MyN).RebarMatIndex = CBX_RebarMat.SelectedIndex
         MySL1(MyN).Rv.Name = CBX_Rv.Text
         MySL1(MyN).Rv.Ast = CDbl(TXT_RV_As.Text)
-        ' H is replaced by the diameter of a circle whose area is Rv.Ast, e.g. Ast 314.16 gives H
-        ' 20. This overrides the value read from TXT_D.
-        MySL1(MyN).H = Math.Sqrt(4 * MySL1(MyN).Rv.Ast / (Math.PI))
         MySL1(MyN).Sh = CDbl(TXT_RV_sH.Text)
         MySL1(MyN).Sv = CDbl(TXT_RV_sV.Text)
     End Sub
@@ -248,7 +242,7 @@ Partial Class FRM_Slabs
                 LST_Slabs.Items.RemoveAt(MyI)
             End If
 
-            If Not IsLaggingSec Then Exit Try
+            If Not IsLaggingSec OrElse kv1 = 0 Then Exit Try
 
             For i = MyI To kv1 - 1
                 tempLagC(i + 1).Copy(tempLagC(i + 1), tempLagC(i))
@@ -314,10 +308,10 @@ Partial Class FRM_Slabs
         Dim Mybo As Boolean = IsNumeric(MyS)
         If Not Mybo Then Throw New Exception("Enter a numeric value")
 
-        Dim MyL As Long
+        Dim MyL As Double
         If Mybo Then
-            ' CLng rounds, so a value such as -0.4 becomes 0 and passes.
-            MyL = CLng(sender.Text)
+            ' CDbl keeps the fraction, so a value such as -0.4 stays negative and is rejected.
+            MyL = CDbl(sender.Text)
             If MyL < 0 Then Throw New Exception("Enter a positive value")
         End If
     End Sub
