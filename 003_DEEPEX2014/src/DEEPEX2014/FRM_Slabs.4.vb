@@ -133,10 +133,11 @@ Partial Public Class FRM_Slabs
         nslabs = Me.LST_Slabs.SelectedIndex
         MySL1(nslabs).Fmax = sender.Text
         Try
-            ' Lowering Fmax below Fall cuts Fall to 67% of its old value, rounded to 2 decimals.
+            ' Lowering Fmax below Fall cuts Fall to 67% of its old value, rounded to 2 decimals,
+            ' but never above Fmax.
             ' For example, Fall = 20 and Fmax = 15 give Fall = 13.4.
             If MySL1(nslabs).Fall > MySL1(nslabs).Fmax Then
-                MySL1(nslabs).Fall = Math.Round(MySL1(nslabs).Fall * 0.67, 2)
+                MySL1(nslabs).Fall = Math.Min(Math.Round(MySL1(nslabs).Fall * 0.67, 2), MySL1(nslabs).Fmax)
                 Me.TXT_Fall.Text = MySL1(nslabs).Fall
             End If
         Catch ex As Exception
