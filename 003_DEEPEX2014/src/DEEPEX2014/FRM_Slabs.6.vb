@@ -156,9 +156,12 @@ Partial Public Class FRM_Slabs
             Dim siz = CStr(sender.text)
             Dim iSLB = LST_Slabs.SelectedIndex
             MySL1(iSLB).ConcMatIndex = MaterialIndex
-            ' Fy comes from the rebar box text; if it does not convert, the outer Try ends the
-            ' update after ConcMatIndex is set but before W and capacities are refreshed.
-            MySL1(iSLB).Fy = CDbl(CBX_fy.Text)
+            ' Fy comes from the rebar box text; if it does not convert, Fy keeps its old value and
+            ' the rest of the slab is still refreshed.
+            Try
+                MySL1(iSLB).Fy = CDbl(CBX_fy.Text)
+            Catch ex As Exception
+            End Try
             MySL1(iSLB).Fc = CDbl(CBX_Fc.Text)
             MySL1(iSLB).E = CDbl(TXT_E.Text)
             ' Same self-weight formula as RecalculateSlabProperties, repeated because g depends on
@@ -246,7 +249,7 @@ Partial Public Class FRM_Slabs
             ' single point draws nothing, and an envelope that is Nothing throws inside the Try.
             If LastStation > 0 Then
                 hasValidEnvelope = True
-                CurveName = "Slab: " & i & ": " & SLB.Name
+                CurveName = "Slab: " & iSLB & ": " & SLB.Name
                 Me.CorrelationValuePicker1.addCurve(New correlationControl.GraphCurve(CurveName, Color.Red, SLB.Menv, SLB.Nenv))
             End If
         Catch ex As Exception
