@@ -5,8 +5,8 @@ Partial Public Class FRM_SlopeOptions
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' The floor of 1 runs after the prompt and tests the value as typed, so any entry below 1 ends
-    ''' as 1 whatever the answer to the prompt.
+    ''' The floor of 1 runs after the prompt, so an entry below 1 ends as 1 unless the prompt's
+    ''' offer of 30 is accepted.
     ''' </summary>
     Private Sub TXT_nVERDIV_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles TXT_VER_nDiv.Validating
 
@@ -27,6 +27,7 @@ Partial Public Class FRM_SlopeOptions
                 ' Only a Yes changes the box; with No, an entry from 1 to 29 is kept as typed.
                 If answer = Windows.Forms.DialogResult.Yes Then
                     sender.Text = 30
+                    v = 30
                 End If
             End If
             If v < 1 Then
@@ -43,10 +44,10 @@ Partial Public Class FRM_SlopeOptions
     ''' Clears the error icon once validation has passed, so a mark left by an earlier rejected
     ''' entry goes away.
     ''' </summary>
-    Private Sub TXT_3D_Yplus_Validated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TXT_Bottom.Validated
+    Private Sub TXT_3D_Yplus_Validated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TXT_3D_Yplus.Validated
         ErrorProvider1.SetError(sender, "")
     End Sub
-    Private Sub TXT_3D_Yplus_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles TXT_Bottom.Validating
+    Private Sub TXT_3D_Yplus_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles TXT_3D_Yplus.Validating
         Dim v As Double
         Dim vm As Double
         ' The entry is compared against the current Ymin text, so Ymin must hold a number before
