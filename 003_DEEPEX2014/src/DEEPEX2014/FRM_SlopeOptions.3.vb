@@ -64,7 +64,7 @@ Partial Public Class FRM_SlopeOptions
                 If (ans = vbYes) Then sender.Text = 100
             End If
 
-            If n < 2 Then sender.TExt = 2
+            If CDbl(sender.Text) < 2 Then sender.TExt = 2
         Catch exc As Exception
             ' Cancelling keeps focus in this box until the text passes. The marker shows the
             ' exception message beside the box.
@@ -144,7 +144,7 @@ Partial Public Class FRM_SlopeOptions
                 Dim ans As Integer = MsgBox(msg, MsgBoxStyle.YesNo, MyProgName & ": WARNING")
                 If (ans = vbYes) Then sender.Text = nrec
             End If
-            If n < 2 Then sender.Text = 2
+            If CDbl(sender.Text) < 2 Then sender.Text = 2
         Catch exc As Exception
             e.Cancel = True
             ErrorProvider1.SetError(sender, exc.Message)
