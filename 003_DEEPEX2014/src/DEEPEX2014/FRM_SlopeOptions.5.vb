@@ -140,16 +140,17 @@ Partial Public Class FRM_SlopeOptions
         If CHK_SpecifyRcoordinates.Checked Then
             CHK_UseSingleRadius.Checked = False
             CHK_UseExactRadius.Checked = False
+            GroupBox3.Visible = False
+            GroupBox4.Visible = False
         End If
     End Sub
 
     ''' <summary>
-    ''' This handles only RB_CrackAuto, and it runs on both check and uncheck. Visibility comes from
-    ''' the sender's Tag, not from Checked. A Tag that CBool cannot convert throws
-    ''' InvalidCastException.
+    ''' This handles only RB_CrackAuto, and it runs on both check and uncheck. The depth fields show
+    ''' only while RB_CrackAuto is not checked.
     ''' </summary>
     Private Sub RB_CrackUser_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RB_CrackAuto.CheckedChanged
-        Dim Crackvisible As Boolean = CBool(sender.Tag)
+        Dim Crackvisible As Boolean = Not RB_CrackAuto.Checked
 
         LAB_L30.Visible = Crackvisible
         TXT_CrackD.Visible = Crackvisible
@@ -179,6 +180,8 @@ Partial Public Class FRM_SlopeOptions
             CHK_SweepPassiveAngle.Enabled = True
 
         Else
+            CHK_ActAngle.Enabled = True
+            CHK_PassAngle.Enabled = True
             CHK_SweepActiveAngle.Enabled = True
             CHK_SweepPassiveAngle.Enabled = True
 
@@ -348,7 +351,7 @@ Partial Public Class FRM_SlopeOptions
     End Sub
 
     ''' <summary>
-    ''' VoiceOffForForm is set here and cleared whenever the form is hidden.
+    ''' VoiceOffForForm is set here and whenever the form is shown, and cleared whenever the form is hidden.
     ''' </summary>
     Public Sub Form_loading(sender As Object, e As EventArgs) Handles MyBase.Load
 
@@ -357,7 +360,7 @@ Partial Public Class FRM_SlopeOptions
     End Sub
 
     Public Sub Form_VisibleChanged(sender As Object, e As EventArgs) Handles Me.VisibleChanged
-        If Not (Visible) Then VoiceOffForForm = False
+        VoiceOffForForm = Visible
 
     End Sub
 
