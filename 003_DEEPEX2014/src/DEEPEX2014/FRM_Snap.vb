@@ -48,7 +48,7 @@ Public Class FRM_Snap
             Dim IsNumber As Boolean = IsNumeric(MyNText)
             If IsNumber = False Then Throw New Exception("Enter a numeric value")
             If IsNumber Then
-                Dim MyN As Long = sender.Text
+                Dim MyN As Double = sender.Text
                 If MyN < 0 Then Throw New Exception("Enter a positive value")
             End If
         End If
