@@ -97,7 +97,7 @@ Partial Public Class FRM_SoilCodeSummary
                             DS(RSI).Staging(0).S(S1).SoilCode_Use = True
                             ' Multiple combinations apply only to Staging(0). The right-wall
                             ' stagings below are always set to single-code use.
-                            DS(RSI).Staging(0).S(S1).UseMultipleCodes = DSuseMulti(RSI)
+                            DS(RSI).Staging(0).S(S1).UseMultipleCodes = If(RSI <= DSuseMulti.GetUpperBound(0), DSuseMulti(RSI), False)
                             ' Math.Max turns a negative case index into case 0 rather than writing
                             ' a negative index.
                             DS(RSI).Staging(0).S(S1).SoilCode_Index = Math.Max(RowSoilCodeIndex(i), 0)
@@ -118,18 +118,18 @@ Partial Public Class FRM_SoilCodeSummary
                     If RowSoilCodeIndex(i) >= 0 Then
                         S1 = RowStageIndex(i)
                         DS(RSI).Staging(0).S(S1).SoilCode_Use = True
-                        DS(RSI).Staging(0).S(S1).UseMultipleCodes = DSuseMulti(RSI)
+                        DS(RSI).Staging(0).S(S1).UseMultipleCodes = If(RSI <= DSuseMulti.GetUpperBound(0), DSuseMulti(RSI), False)
 
                         DS(RSI).Staging(0).S(S1).SoilCode_Index = Math.Max(RowSoilCodeIndex(i), 0)
                         DS(RSI).Staging(0).S(S1).SoilCode_Case = Math.Max(RowSoilCaseIndex(i), 0)
                         If DS(RSI).UseRightWall = True Then
                             ST = DS(RSI).GetNumberOfWalls
                             For W = 1 To ST
-                                DS(RSI).Staging(1).S(S1).SoilCode_Use = True
-                                DS(RSI).Staging(1).S(S1).UseMultipleCodes = False
+                                DS(RSI).Staging(W).S(S1).SoilCode_Use = True
+                                DS(RSI).Staging(W).S(S1).UseMultipleCodes = False
 
-                                DS(RSI).Staging(1).S(S1).SoilCode_Index = Math.Max(RowSoilCodeIndex(i), 0)
-                                DS(RSI).Staging(1).S(S1).SoilCode_Case = Math.Max(RowSoilCaseIndex(i), 0)
+                                DS(RSI).Staging(W).S(S1).SoilCode_Index = Math.Max(RowSoilCodeIndex(i), 0)
+                                DS(RSI).Staging(W).S(S1).SoilCode_Case = Math.Max(RowSoilCaseIndex(i), 0)
                             Next
                         End If
                     End If
@@ -550,8 +550,8 @@ Partial Public Class FRM_SoilCodeSummary
 
         C1 = CBX_SoilCode2.SelectedIndex
         C2 = CBX_SoilCodeCase2.SelectedIndex
-        ' DGR must have a current cell here. Otherwise this throws before the chosen row is
-        ' replaced.
+        ' Without a current cell in DGR there is no row to replace, so nothing more is done.
+        If DGR.CurrentCell Is Nothing Then Exit Sub
         SLN = DGR.CurrentCell.RowIndex
 
         Try
