@@ -6,7 +6,7 @@ Partial Public Class FRM_SoilCodeSummary
         Dim iRowIndex As Integer
         Dim iRowCount As Integer
         Try
-            iRowIndex = DGR.CurrentCell.RowIndex
+            iRowIndex = e.Row.Index
             iRowCount = DGR.Rows.Count - 1
             ' When the grid holds a single row, the throw cancels the deletion through the catch
             ' below.
@@ -522,6 +522,7 @@ Partial Public Class FRM_SoilCodeSummary
                     End If
                 Loop
             Catch ex As Exception
+                MsgBox("The import stopped at record " & LNG.ToString & " because it could not be read. The combinations may be incomplete." & vbCrLf & ex.Message, MsgBoxStyle.Exclamation, MyProgName & ": Warning")
             End Try
 
             ' Row headers are renumbered after every import, whether it was complete or partial.
