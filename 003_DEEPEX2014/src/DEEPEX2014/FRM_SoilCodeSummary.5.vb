@@ -146,6 +146,7 @@ Partial Public Class FRM_SoilCodeSummary
 
             FileClose(6)
         Catch ex As Exception
+            MsgBox(ex.Message)
 
         End Try
 
