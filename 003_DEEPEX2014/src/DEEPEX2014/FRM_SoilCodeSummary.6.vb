@@ -156,7 +156,7 @@ Partial Public Class FRM_SoilCodeSummary
 
     End Sub
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-        Dim SaveDia As New SaveFileDialog()
+        Using SaveDia As New SaveFileDialog()
         SaveDia.Title = "Save User Defined Design Approach to External File"
         SaveDia.Filter = "Text tab delimited file (*.TXT)|*.TXT"
         If SaveDia.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
@@ -169,6 +169,7 @@ Partial Public Class FRM_SoilCodeSummary
 
             End Try
         End If
+        End Using
 
     End Sub
     Public Sub Form_loading(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -179,11 +180,14 @@ Partial Public Class FRM_SoilCodeSummary
     Public Sub Form_VisibleChanged(sender As Object, e As EventArgs) Handles Me.VisibleChanged
         If Me.Visible = False Then
             VoiceOffForForm = False
+        Else
+            VoiceOffForForm = True
         End If
     End Sub
 
     Private Sub DGR_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles DGR.CellContentClick
         Dim ColNum As Integer = e.ColumnIndex
+        If e.RowIndex < 0 Then Exit Sub
 
         Select Case ColNum
             Case Is = 51
