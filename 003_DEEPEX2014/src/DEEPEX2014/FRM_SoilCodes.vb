@@ -487,7 +487,6 @@ Public Class FRM_SoilCodes
                     allFile &= tempL & vbNewLine
                     N_linee = N_linee + 1
                 Loop
-                N_linee = N_linee + -1
                 FileClose(6)
                 IdxData = allFile
                 CurrentLine = 1  'saltiamo la prima linea di intestazione
@@ -598,7 +597,7 @@ Public Class FRM_SoilCodes
 
         Dim MSGtitle As String = "This action will alter permanent load combinations."
         MSGtitle = MSGtitle & vbNewLine & "Do you want to proceed?"
-        Dim Ans As Integer = MsgBox(MSGtitle, MsgBoxStyle.OkOnly, MyProgName & ": WARNING")
+        Dim Ans As Integer = MsgBox(MSGtitle, MsgBoxStyle.YesNo, MyProgName & ": WARNING")
         Try
             FileClose(6)
         Catch ex As Exception : End Try
@@ -654,10 +653,11 @@ Public Class FRM_SoilCodes
                     Linredb = Linredb & Nome & vbTab & Case1 & vbTab & CStr(F_FR) & vbTab & CStr(C) & vbTab & CStr(Su) & vbTab & CStr(Wall) & vbTab & CStr(LoadT) & vbTab
                     Linredb = Linredb & CStr(LoadP) & vbTab & CStr(AnchT) & vbTab & CStr(AnchP) & vbTab & CStr(Eq) & vbTab & CStr(DSTAB) & vbTab & CStr(STAB) & vbTab & CStr(Res) & vbTab & "'END LINE'" & vbNewLine
                 Next
-                FileOpen(6, path, OpenMode.Input)
+                FileOpen(6, path, OpenMode.Output)
                 PrintLine(6, Linredb)
                 FileClose(6)
             Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Critical, MyProgName & ": ERROR")
             End Try
         End If
     End Sub
