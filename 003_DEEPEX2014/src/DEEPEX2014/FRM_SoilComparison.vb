@@ -106,7 +106,7 @@ Public Class FRM_SoilComparison
             dgv.Rows.Add(rowVals.ToArray())
         Next
 
-        For i = 3 To minCount - 1
+        For i = 3 To dgv.Columns.Count - 1
             dgv.Columns(i).Width = 50
         Next
 
