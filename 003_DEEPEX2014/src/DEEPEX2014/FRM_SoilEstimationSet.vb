@@ -236,6 +236,7 @@ Public Class FRM_SoilEstimationSet
 
         If i >= 0 Then
             Me.MySets(i).Name = sender.Text
+            Me.LST.Items(i) = Me.MySets(i).Name
         Else
             Exit Sub
         End If
