@@ -52,7 +52,7 @@ Partial Public Class FRM_SoilNail
         End If
         If RB_PrestALL.Checked = True Then
             J1 = 0
-            J2 = Int(TXT_Pr2.Text)
+            J2 = P3.DesignSections(nSectionCur).GetNumberOfStages
         End If
         ' Clamp the upper stage to the stage count of the current section. If J1 ends up above J2,
         ' the loop writes nothing.
