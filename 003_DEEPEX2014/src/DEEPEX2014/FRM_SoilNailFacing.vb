@@ -62,9 +62,9 @@ Public Class FRM_SoilNailFacing
 
                 'see if there are any nails linked to that facing
                 For n = 0 To .DesignSections(nDES).SoilNails.Count - 1
-                    ' Only nails flagged as connected and holding a facing index of 0 or more are
+                    ' Only nails flagged as connected and holding the edited facing's index are
                     ' moved to follow the edited facing.
-                    If .DesignSections(nDES).SoilNails(n).ConnectToFacing And .DesignSections(nDES).SoilNails(n).FacingIndex >= 0 Then
+                    If .DesignSections(nDES).SoilNails(n).ConnectToFacing And .DesignSections(nDES).SoilNails(n).FacingIndex = iFacing Then
                         .DesignSections(nDES).SoilNails(n).RepositionNailOnFacing(.DesignSections(nDES).SoilNails(n), .DesignSections(nDES).SoilNailFacings(iFacing), 0, .DesignSections(nDES), Project3D)
                     End If
                 Next
