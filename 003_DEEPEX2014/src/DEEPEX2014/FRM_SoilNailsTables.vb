@@ -76,6 +76,7 @@ Public Class FRM_SoilNailsTables
     Dim nS As Integer = S.Count - 1
     For i = 0 To nS
       D.Rows.Add()
+      D.Rows(i).Tag = S(i)
       D(0, i).Value = S(i).Name
       D(1, i).Value = CStr(S(i).TiebackIndex) & ": " & MOD_3D_Project.Project3D.Tiebacks(S(i).TiebackIndex).Name
       D(2, i).Value = Math.Round(S(i).Angle, 3)
@@ -193,22 +194,32 @@ Public Class FRM_SoilNailsTables
     End Try
   End Sub
 
+  Private Sub DGR_Sorted(sender As Object, e As EventArgs) Handles DataGridView1.Sorted
+    Dim sortedNails As New List(Of SoilNail)
+    For Each r As DataGridViewRow In DataGridView1.Rows
+      If r.Tag IsNot Nothing Then sortedNails.Add(CType(r.Tag, SoilNail))
+    Next
+    tempNails.Clear()
+    tempNails.AddRange(sortedNails)
+  End Sub
+
   Private Sub DGR_CellValidating(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellValidatingEventArgs) Handles DataGridView1.CellValidating
     Dim s As String = ""
     Dim d As Double = 0
     Dim icol As Integer = e.ColumnIndex
     Dim irow As Integer = e.RowIndex
+    Me.ErrorProvider1.SetError(sender, "")
     Try
-      ' An empty cell makes ToString throw, which cancels the edit.
-      s = sender(icol, irow).Value.ToString
+      ' A missing value makes ToString throw, which cancels the edit.
+      s = e.FormattedValue.ToString
     Catch ex As Exception
       e.Cancel = True
       Me.ErrorProvider1.SetError(sender, ex.Message)
     End Try
     Try
-      ' Grouted length, free length and spacing must parse as numbers, or the user cannot leave
-      ' the cell.
-      If icol = 5 Or icol = 6 Or icol = 7 Then
+      ' Angle, X, Z, grouted length, free length and spacing must parse as numbers, or the user
+      ' cannot leave the cell.
+      If icol >= 2 And icol <= 7 Then
         If CDbl(s) > d Then Exit Sub
       End If
     Catch ex As Exception
@@ -262,6 +273,8 @@ Public Class FRM_SoilNailsTables
             If CDbl(DataGridView1(icol, irow).Value.ToString) > dmin Then
               tempNails(irow).Lfix = CDbl(sender(icol, irow).Value.ToString)
               DataGridView1(icol, irow).Value = tempNails(irow).Lfix
+            Else
+              DataGridView1(icol, irow).Value = d
             End If
           Catch ex As Exception
             DataGridView1(icol, irow).Value = d
@@ -272,6 +285,8 @@ Public Class FRM_SoilNailsTables
             If CDbl(DataGridView1(icol, irow).Value.ToString) > dmin Then
               tempNails(irow).Lfree = CDbl(sender(icol, irow).Value.ToString)
               DataGridView1(icol, irow).Value = tempNails(irow).Lfree
+            Else
+              DataGridView1(icol, irow).Value = d
             End If
           Catch ex As Exception
             DataGridView1(icol, irow).Value = d
@@ -282,6 +297,8 @@ Public Class FRM_SoilNailsTables
             If CDbl(DataGridView1(icol, irow).Value.ToString) > dmin Then
               tempNails(irow).S = CDbl(sender(icol, irow).Value.ToString)
               DataGridView1(icol, irow).Value = tempNails(irow).S
+            Else
+              DataGridView1(icol, irow).Value = d
             End If
           Catch ex As Exception
             DataGridView1(icol, irow).Value = d
