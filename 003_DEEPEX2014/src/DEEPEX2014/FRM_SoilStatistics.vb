@@ -234,7 +234,7 @@ Public Class FRM_SoilStatistics
     ''' by throwing; the message becomes the ErrorProvider text.
     ''' </summary>
     Private Sub ValidatePositiveNumber(ByVal sender As Object)
-        Dim val As Long
+        Dim val As Double
         Dim valStr As String
         Dim valBool As Boolean
 
@@ -251,10 +251,9 @@ Public Class FRM_SoilStatistics
         End If
 
         If valBool Then
-            ' CLng rounds to the nearest whole number before the sign test. "-0.4" becomes 0 and
-            ' passes, while "-0.6" becomes -1 and is rejected. A numeric text too large for a Long
-            ' throws an overflow, which the caller shows as the error.
-            val = CLng(sender.Text)
+            ' CDbl keeps the fraction, so any value below zero is rejected. A conversion error
+            ' throws, which the caller shows as the error.
+            val = CDbl(sender.Text)
             If val < 0 Then
                 Throw New Exception("Enter a positive value")
             End If
@@ -968,7 +967,7 @@ Public Class FRM_SoilStatistics
         Dim i As Integer
         Dim Msg As String
         Dim resp As Integer
-        Dim ClearSectionResults As Boolean
+        Dim ClearSectionResults As Boolean = True
 
         Try
             For i = 1 To MODsoils.Nsoils
