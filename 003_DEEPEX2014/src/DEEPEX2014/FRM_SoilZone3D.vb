@@ -64,9 +64,28 @@ Public Class FRM_SoilZone3D
     End Sub
 
     Private Sub BTNOk_Click(sender As Object, e As EventArgs) Handles BTNOk.Click
+        If Not IsNum(TXT_Ztop.Text) OrElse Not IsNum(TXT_Zbot.Text) OrElse Not IsNum(TXT_Mesh.Text) Then
+            MessageBox.Show("Please enter numeric values.")
+            Return
+        End If
+        For Each r As DataGridViewRow In DGV.Rows
+            If Not IsNum(r.Cells(2).Value) Then
+                MessageBox.Show("Please enter numeric values.")
+                Return
+            End If
+        Next
         GetVals = True
         Me.Hide()
     End Sub
+
+    Private Function IsNum(ByVal v As Object) As Boolean
+        Try
+            Dim d As Double = CDbl(v)
+            Return True
+        Catch ex As Exception
+            Return False
+        End Try
+    End Function
 
     Private Sub BTNCancel_Click(sender As Object, e As EventArgs) Handles BTNCancel.Click
         Me.Hide()
@@ -90,8 +109,8 @@ Public Class FRM_SoilZone3D
         If o.StageProperties.Count > 0 Then
             For i = 0 To o.StageProperties.Count - 1
                 DGV.Rows.Add()
-                ' Stages later than nST are shown as nST.
-                DGV.Item(0, i).Value = COL_STAGE.Items(Math.Min(o.StageProperties(i).MyStage, nST))
+                ' Stages later than the last listed stage are shown as the last listed stage.
+                DGV.Item(0, i).Value = COL_STAGE.Items(Math.Min(o.StageProperties(i).MyStage, COL_STAGE.Items.Count - 1))
                 ' MXS is the last item index. With Soils.Count = 4 it is 2, so soil index 5 shows
                 ' as item 2.
                 DGV.Item(1, i).Value = COL_LAYER.Items(Math.Min(o.StageProperties(i).SoilIndex - 1, MXS))
