@@ -86,6 +86,7 @@ Partial Public Class FRM_Soil_Reinforcement
         ' below.
         Me.ShowDialog()
         If GetValues Then GetSupport(Project3D.DesignSections(nSectionCur).SoilReinforcements(MyCurrentSP), MyStage1, Project3D.DesignSections(nSectionCur).ProjectInfo)
+        ValuesAreChangedB = GetValues
 
     End Sub
 
@@ -104,6 +105,7 @@ Partial Public Class FRM_Soil_Reinforcement
             Dim i As Integer
             Dim N As Integer
             Dim S As String
+            CBX_Type.SelectedIndex = o.Type
             Dim AA As Integer = CBX_Type.SelectedIndex
             CBX_Index.Items.Clear()
             Select Case AA
@@ -151,6 +153,7 @@ Partial Public Class FRM_Soil_Reinforcement
         CorrelationValuePicker1.YAxisTitle = CorrelationValuePicker1.YAxisTitle & " (" & Project3D.GeneralInfo.UnitF & ")"
         Me.ShowDialog()
         If GetValues Then GetSupport(o, MyStage1, Project3D.GeneralInfo)
+        ValuesAreChangedB = GetValues
 
     End Sub
     Private Sub UpdateMyUnits(ByVal MyI As ProjectInformation)
