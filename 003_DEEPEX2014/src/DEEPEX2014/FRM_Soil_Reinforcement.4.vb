@@ -300,7 +300,7 @@ Partial Public Class FRM_Soil_Reinforcement
                         TXT_S.Enabled = True
                     End If
                 Case 1
-                    If Project3D.GeoGrids Is Nothing Then
+                    If Project3D.GeoGrids Is Nothing OrElse Project3D.GeoGrids.Count = 0 Then
                         CreateStructuralSections(1, Project3D)
                     End If
                     For index = 0 To Project3D.GeoGrids.Count - 1
@@ -329,6 +329,9 @@ Partial Public Class FRM_Soil_Reinforcement
                     Next
                     CBX_Index.SelectedIndex = 0
                     PAN_WIDTH.Visible = True
+                    Txt_RF_I.Enabled = True
+                    Txt_RF_D.Enabled = True
+                    Txt_RF_C.Enabled = True
                     If CHB_IsContinuous.Checked = True Then
                         TXT_b_Geo.Enabled = False
                     Else
@@ -341,10 +344,16 @@ Partial Public Class FRM_Soil_Reinforcement
     End Sub
 
     Private Sub CHB_IsContinuous_CheckedChanged(sender As Object, e As EventArgs) Handles CHB_IsContinuous.CheckedChanged
-        ' A continuous reinforcement has no separate width, so the width panel is shown only when
-        ' the box is unchecked.
+        ' A continuous reinforcement has no separate width, so for geogrids and geotextiles the
+        ' width panel is shown only when the box is unchecked. Steel strips never show it.
         Dim IsControU As Boolean = CHB_IsContinuous.Checked
-        PAN_WIDTH.Visible = Not IsControU
+        If CBX_Type.SelectedIndex = 0 Then
+            PAN_WIDTH.Visible = False
+            TXT_S.Enabled = Not IsControU
+        Else
+            PAN_WIDTH.Visible = Not IsControU
+            TXT_b_Geo.Enabled = Not IsControU
+        End If
     End Sub
 
     ''' <summary>
