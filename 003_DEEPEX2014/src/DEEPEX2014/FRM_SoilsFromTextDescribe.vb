@@ -30,6 +30,7 @@ Public Class FRM_SoilsFromTextDescribe
     Public Sub New(tempB As Boolean, ByRef EraseExistB As Boolean)
         ' This call is required by the designer.
         InitializeComponent()
+        Genhere = tempB
         CHK_EraseExisting.Checked = EraseExistB
         ' Add any initialization after the InitializeComponent() call.
     End Sub
