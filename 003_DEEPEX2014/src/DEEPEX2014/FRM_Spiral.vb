@@ -13,6 +13,7 @@ Public Class FRM_Spiral
     Private L1() As Integer ' used to keep track of which corrections were changed...
     Private UpdateGridNow As Boolean
     Private MyCopyIndex As Integer = -1
+    Private DeletingRow As Integer = -1
 
     Public Sub New(ByRef xDoc As System.Xml.XmlDocument, ByRef node As System.Xml.XmlElement)
         MyBase.New()
@@ -186,7 +187,7 @@ Public Class FRM_Spiral
                 Next
                 If N1 > N0 Then LST.SelectedIndex = N1
             End If
-        ElseIf FileName.EndsWith("csv") And OpenFileDialog1.FilterIndex = 2 Then
+        ElseIf FileName.ToUpper().EndsWith("CSV") And OpenFileDialog1.FilterIndex = 2 Then
             Dim S2 As New SpiralCorrection
 
             Dim N0 As Integer = -1
@@ -208,7 +209,7 @@ Public Class FRM_Spiral
                 L1(I) = -1
                 LST.SelectedIndex = N1
             End If
-        ElseIf FileName.EndsWith("SPI") And OpenFileDialog1.FilterIndex = 3 Then
+        ElseIf FileName.ToUpper().EndsWith("SPI") And OpenFileDialog1.FilterIndex = 3 Then
             Dim S2 As New SpiralCorrection
 
             Dim N0 As Integer = -1
@@ -230,7 +231,7 @@ Public Class FRM_Spiral
                 LST.SelectedIndex = N1
             End If
 
-        ElseIf FileName.EndsWith("TXT") And OpenFileDialog1.FilterIndex = 4 Then
+        ElseIf FileName.ToUpper().EndsWith("TXT") And OpenFileDialog1.FilterIndex = 4 Then
             Dim S2 As New SpiralCorrection
 
             Dim N0 As Integer = -1
@@ -255,6 +256,11 @@ Public Class FRM_Spiral
 
         If S IsNot Nothing Then LST.Enabled = True
 L0:
+        If S IsNot Nothing AndAlso L1 Is Nothing Then
+            S = Nothing
+        ElseIf S IsNot Nothing AndAlso S.GetUpperBound(0) > L1.GetUpperBound(0) Then
+            ReDim Preserve S(L1.GetUpperBound(0))
+        End If
     End Sub
 
     Private Sub DGR_CellValidated(sender As Object, e As DataGridViewCellEventArgs) Handles DGR.CellValidated
@@ -285,12 +291,16 @@ L0:
         DGR.Item(2, ROW).Value = S(N).B(ROW)
     End Sub
 
+    Private Sub DGR_UserDeletingRow(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DGR.UserDeletingRow
+        DeletingRow = e.Row.Index
+    End Sub
+
     Private Sub DGR_UserDeletedRow(sender As Object, e As DataGridViewRowEventArgs) Handles DGR.UserDeletedRow
         ' IF THE USER DELETES A ROW, UPDATE CORRECTION
         On Error Resume Next
 
         If UpdateGridNow Then Exit Sub
-        Dim ROW As Integer = e.Row.Index
+        Dim ROW As Integer = DeletingRow
         Dim N As Integer = LST.SelectedIndex
         ' Grid row index equals point index.
         S(N).DeletePoint(ROW)
@@ -308,6 +318,7 @@ L0:
         S(N) = New SpiralCorrection
         S(N).Name = "Correction " & N + 1
         LST.Items.Add(S(N).Name)
+        LST.SelectedIndex = N
         Me.Update(S(N))
         LST.Enabled = True
         GRB_General.Enabled = True
