@@ -24,8 +24,9 @@ Public Class FRM_SplayWiz
         If GetVals = True Then
             SplaySection = CBX_SPLAYS.SelectedIndex
             StrutSection = CBX_STRUT.SelectedIndex
-            ' The text is converted to Double implicitly, so it must parse as a number.
-            SplayOffset = TXT_SplayOffset.Text
+            ' Text that does not parse as a number keeps the default offset.
+            Dim ParsedOffset As Double
+            If Double.TryParse(TXT_SplayOffset.Text, ParsedOffset) Then SplayOffset = ParsedOffset
         End If
     End Sub
 
