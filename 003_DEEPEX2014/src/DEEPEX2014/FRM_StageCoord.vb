@@ -699,10 +699,10 @@ Public Class FRM_StageCoord
 
                 If Project3D.DesignSections(nSectionCur).UseRightWall Then
                     Try
-                        ' The point removed from StagesR is counted back from the end of the left
-                        ' surface: with nR1 = 5 and row 2 deleted, point 3 goes. Failures are
+                        ' The point removed from StagesR has the same index as the deleted row,
+                        ' since its left surface is a point-for-point copy. Failures are
                         ' ignored, and the grid row is still removed.
-                        Erase_SurfacePoint(.StagesR(LST_ST.SelectedIndex), nR1 - nr, True)
+                        Erase_SurfacePoint(.StagesR(LST_ST.SelectedIndex), nr, True)
                     Catch ex As Exception
                     End Try
 
@@ -751,6 +751,7 @@ Public Class FRM_StageCoord
     End Sub
 
     Private Sub DGR_RR_CellValidated(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DGRRR.CellValidated
+        If IsUpdating Then Exit Sub
         Dim ix, iy, N, ST As Integer
         ix = DGRRR.CurrentCell.ColumnIndex
         iy = DGRRR.CurrentCell.RowIndex
@@ -829,9 +830,9 @@ Public Class FRM_StageCoord
             nR1 = .Stages(LST_ST.SelectedIndex).SurfaceL.GetUpperBound(0)
             If Project3D.DesignSections(nSectionCur).UseRightWall Then
                 Try
-                    ' Only StagesR is changed here, at index nR1 - nr; the grid removes its own
+                    ' Only StagesR is changed here, at index nr; the grid removes its own
                     ' row once this handler returns without cancelling.
-                    Erase_SurfacePoint(.StagesR(LST_ST.SelectedIndex), nR1 - nr, False)
+                    Erase_SurfacePoint(.StagesR(LST_ST.SelectedIndex), nr, False)
                 Catch ex As Exception
                 End Try
 
@@ -1001,9 +1002,9 @@ Public Class FRM_StageCoord
             ST.SurfaceR(n0).X = X
             ST.SurfaceR(n0).Y = Y
 
-            ' With a right wall the whole right surface is copied onto StagesR's left surface
-            ' after the insert, so both have the same length.
-            If Project3D.DesignSections(nSectionCur).UseRightWall = True Then
+            ' With a right wall, an insert in the centre surface is followed by copying the whole
+            ' right surface onto StagesR's left surface, so both have the same length.
+            If Project3D.DesignSections(nSectionCur).UseRightWall = True And ST Is Project3D.DesignSections(nSectionCur).Staging(0).S(myN) Then
                 ReDim Preserve Project3D.DesignSections(nSectionCur).StagesR(LST_ST.SelectedIndex).SurfaceL(n1 + 1)
                 For i = 0 To n1 + 1
                     Project3D.DesignSections(nSectionCur).StagesR(LST_ST.SelectedIndex).SurfaceL(i) = ST.SurfaceR(i)
@@ -1048,7 +1049,7 @@ Public Class FRM_StageCoord
             ' deleted.
             If ni1 >= 1 Then
                 str = "WARNING: THIS ACTION WILL DELETE THE CURRENT STAGE." & vbCrLf
-                str += "Do you want to delete the current stage " & StageCur & " ?"
+                str += "Do you want to delete the current stage " & ii & " ?"
                 icc = MsgBox(str, MsgBoxStyle.YesNoCancel, "DEEP WARNING: STAGE TO DELETE")
                 If icc = vbYes Then
                     ' Clearing IsCalculated marks earlier results as out of date.
