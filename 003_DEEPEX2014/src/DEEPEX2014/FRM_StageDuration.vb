@@ -146,6 +146,7 @@ Public Class FRM_StageDuration
     End Sub
     Private Sub BTNOk_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BTNOk.Click
         ' Hide ends ShowDialog and keeps the control values readable afterwards.
+        If Not CHK_UseTable.Checked AndAlso Not IsNumeric(TXT_Days.Text) Then MsgBox("Enter a numeric value") : Exit Sub
         GetVals = True
         Me.Hide()
     End Sub
