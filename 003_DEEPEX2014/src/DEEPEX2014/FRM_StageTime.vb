@@ -36,13 +36,14 @@ Public Class FRM_StageTime
 
             ''first get general parameters to the form
             nSectionCur = nSectionCur1
-            ' Reads the stages of the section that was passed in, before nSectionCur is redirected
-            ' to its parent. All writes after the dialog go to the parent.
-            UpdateGenPamFromStage(.DesignSections(nSectionCur).Staging(0).S)
 
             ''force the current section to the parent section
             nSectionCur = GetMyDSparent(.DesignSections, nSectionCur)
 
+            ' Reads the stages of the parent section, where all writes after the dialog go.
+            UpdateGenPamFromStage(.DesignSections(nSectionCur).Staging(0).S)
+
+            nST_T = MyN
             Try
                 UpdateForm_1(i:=MyN, tempDGR:=True)
             Catch ex As Exception
@@ -83,7 +84,7 @@ Public Class FRM_StageTime
             Dim n1 = D_ST.GetUpperBound(0)
 
             ' SetDate raises DateChanged, so the calendar handlers run here against stage nST_T,
-            ' which can differ from i. In the constructor nST_T is 0 whatever MyN is.
+            ' which can differ from i. The constructor sets nST_T to MyN before calling this.
             CAL_START.SetDate(D_ST(i))
             CAL_END.SetDate(D_EN(i))
             TXT_Duration.Text = D_DUR(i)
@@ -512,8 +513,8 @@ Public Class FRM_StageTime
             nItem = e.RowIndex
             ncol = e.ColumnIndex
 
-            ' nST_T is set only here, to the row being left. The text boxes and calendars always
-            ' edit stage nST_T, which stays 0 until a grid cell is validated.
+            ' nST_T is set here, to the row being left, and by the constructor to the stage it
+            ' opens on. The text boxes and calendars always edit stage nST_T.
             nST_T = nItem
 
             Select Case ncol
@@ -566,6 +567,9 @@ Public Class FRM_StageTime
                 Case 3
                     Try
                         dValue = e.FormattedValue
+                        If dValue < 0 Then
+                            Throw New System.Exception
+                        End If
                         D_OVER(nItem) = dValue
                         UpdateForm_1(nST_T, False)
                     Catch ex As Exception
