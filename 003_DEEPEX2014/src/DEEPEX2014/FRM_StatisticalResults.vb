@@ -139,12 +139,18 @@ Public Class FRM_StatisticalResults
         Dim bmp As New Bitmap(PBB_ELEV.Width, PBB_ELEV.Height)
         Dim g As Graphics = Graphics.FromImage(bmp)
         g.Clear(Color.White)
+        g.Dispose()
+        Dim oldImg As Image = PBB_ELEV.Image
         PBB_ELEV.Image = bmp
+        If oldImg IsNot Nothing Then oldImg.Dispose()
 
         Dim bmp1 As New Bitmap(PBX_STAT.Width, PBX_STAT.Height)
         Dim g1 As Graphics = Graphics.FromImage(bmp1)
         g1.Clear(Color.White)
+        g1.Dispose()
+        Dim oldImg1 As Image = PBX_STAT.Image
         PBX_STAT.Image = bmp1
+        If oldImg1 IsNot Nothing Then oldImg1.Dispose()
     End Sub
 
     Private Sub LST_DISTRIBUTION_SelectedIndexChanged(sender As Object, e As EventArgs) Handles LST_DISTRIBUTION.SelectedIndexChanged
@@ -228,7 +234,10 @@ Public Class FRM_StatisticalResults
         Dim g As Graphics = Graphics.FromImage(bmp)
         g.Clear(Color.White)
         SoilStatisticalDrawGraph.DrawStatisticalDistributionSetGraph(g, s, w_box, h_box, k_x_0, k_y_0, Pens.Black, Brushes.Orange, DEEPEX2014.MyFontMedium, DEEPEX2014.MyFontLarge, Project3D.GeneralInfo)
+        g.Dispose()
+        Dim oldImg As Image = p.Image
         p.Image = bmp
+        If oldImg IsNot Nothing Then oldImg.Dispose()
     End Sub
     Private Sub Splt_Resize(sender As Object, e As EventArgs) Handles SPLT_GRAPHS.Resize, SPLT_GRAPHS.SplitterMoved
         Dim i As Integer = LST_DISTRIBUTION.SelectedIndex
@@ -291,6 +300,8 @@ Public Class FRM_StatisticalResults
 
         ' With no item types the previous image stays in place.
         If ItemTypes.Count = 0 Then
+            g.Dispose()
+            bmp.Dispose()
             Exit Sub
         End If
         Dim C As Boring
@@ -302,8 +313,11 @@ Public Class FRM_StatisticalResults
         End If
 
         SoilStatisticalDrawGraph.DrawCustomForReport(g, DS, S, k_x_0, k_y_0, C, sBoring, -1, Project3D.SPT_Records, w_legend, w_box, h_box, MyFontLarge, MyFontMedium, MyFontSmall, 20, False, 100, ItemTypes, SoilType, Project3D.Soils)
+        g.Dispose()
 
+        Dim oldImg As Image = P.Image
         P.Image = bmp
+        If oldImg IsNot Nothing Then oldImg.Dispose()
     End Sub
     Private Sub CBX_DesignSection_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CBX_DesignSection.SelectedIndexChanged
         DrawImageAllSetsItems()
