@@ -169,6 +169,7 @@ Namespace DEEPEX2014
             Catch ex As Exception
 
             End Try
+            MyG.Dispose()
 
         End Sub
 
@@ -180,6 +181,7 @@ Namespace DEEPEX2014
             ' Drawing is not retained by the form, so the old image is cleared before repainting
             ' at the new size.
             MyG.Clear(Color.White)
+            MyG.Dispose()
 
             Try
                 Call InvokePaint(Me, pe)
@@ -221,6 +223,7 @@ Namespace DEEPEX2014
             Try
                 MyG = Me.CreateGraphics
                 MyG.Clear(Color.White)
+                MyG.Dispose()
                 ' The area is cleared first so the old bars do not remain under the redrawn graph.
                 Me.InvokePaint(Me, pe)
             Catch ex As Exception
@@ -255,12 +258,16 @@ Namespace DEEPEX2014
                 Dim MyD As IDataObject
                 ' Passing True keeps the image on the clipboard after the application exits.
                 Clipboard.SetDataObject(bit, True)
-                MyG.Dispose()
-                bit.Dispose()
 
             Catch ex As Exception
                 ' Of the drawing paths, only this one reports errors to the user.
                 MsgBox(ex.ToString)
+            Finally
+                MyG.Dispose()
+                bit.Dispose()
+                MyFontV.Dispose()
+                MyFont7.Dispose()
+                MyFont11.Dispose()
             End Try
 
         End Sub
@@ -351,6 +358,13 @@ Namespace DEEPEX2014
             HeaderText = System.DateTime.Now
             ' The graph always fits on one page.
             ev.HasMorePages = False
+            MyBrushFill.Dispose()
+            MyPen7.Dispose()
+            MyGraphTitleFont.Dispose()
+            MyFontV.Dispose()
+            MyFont7.Dispose()
+            MyFont11.Dispose()
+            myFontSettings.Dispose()
         End Sub
 
         Private Sub InitFormLocale()
