@@ -53,7 +53,7 @@ Public Class FRM_SteelBeam
             Label23.Visible = False
         End If
 
-        If (EnableHS = False) Then
+        If (EnableH = False) Then
             RB_IsBeam.Visible = False
             CBX_SteelSection.Visible = False
         End If
@@ -165,7 +165,7 @@ Public Class FRM_SteelBeam
         BM.D = CDbl(TXT_D.Text)
         BM.E = CDbl(TXT_E.Text)
         If BM.E = 0 Then BM.E = Project3D.Steel(0).E
-        If BM.E < 0.5 * BM.E Then BM.E = CDbl(BM.E = Project3D.Steel(0).E)
+        If BM.E < 0.5 * BM.E Then BM.E = Project3D.Steel(0).E
         BM.Fy = CDbl(TXT_Fy.Text)
         BM.Ixx = CDbl(TXT_Ixx.Text)
         BM.Iyy = CDbl(TXT_Iyy.Text)
@@ -203,10 +203,9 @@ Public Class FRM_SteelBeam
             BM.Type = 2
         End If
 
-        ' Only the Flat button is read. Vertical and Custom both give IsFlat False and Rotation
-        ' 90, and TXT_AngleB is not read.
+        ' Flat and Vertical give Rotation 0, and Custom takes the angle from TXT_AngleB.
         If Me.RB_IsFlat.Checked Then BM.IsFlat = True Else BM.IsFlat = False
-        If BM.IsFlat Then BM.Rotation = 0 Else BM.Rotation = 90
+        If Me.RB_RotateCustom.Checked Then BM.Rotation = CDbl(TXT_AngleB.Text) Else BM.Rotation = 0
 
     End Sub
 
@@ -388,12 +387,10 @@ Public Class FRM_SteelBeam
         End If
     End Function
     ''' <summary>
-    ''' Empty or non-numeric text throws. CLng rounds to the nearest whole number with halves going
-    ''' to even, so "-0.4" and "-0.5" become 0 and pass. Text beyond the Long range throws
-    ''' OverflowException, whose message is shown.
+    ''' Empty or non-numeric text throws, and any value below zero, such as "-0.4", is rejected.
     ''' </summary>
     Private Sub ValidatePositiveNumber(ByVal sender As Object)
-        Dim lValue As Long
+        Dim lValue As Double
         Dim val As String
         Dim bNumeric As Boolean
 
@@ -404,7 +401,7 @@ Public Class FRM_SteelBeam
         bNumeric = IsNumeric(val)
         If Not bNumeric Then Throw New System.Exception("Enter a numeric value")
         If bNumeric Then
-            lValue = CLng(sender.Text)
+            lValue = CDbl(sender.Text)
             If lValue < 0 Then
                 Throw New System.Exception("Enter a positive value")
             End If
@@ -908,7 +905,7 @@ Public Class FRM_SteelBeam
         End If
         If e.KeyChar = vbCr Then
             MyBM.Section = ui
-            CBX_Pipe.Text = ui
+            CBX_SectionsHSS.Text = ui
             Dim BMhss As New SteelBeam
             BMhss.E = MyBM.E
             BMhss.Fy = MyBM.Fy
@@ -944,9 +941,9 @@ Public Class FRM_SteelBeam
         Dim resDLG As DialogResult = dlgSaveFile.ShowDialog()
         If resDLG = DialogResult.OK Then
             Dim fN As Integer = 189
-            ' From here on any failure, including the write itself, is silent and shows no
-            ' message.
-            On Error Resume Next ' If there is an error, do nothing
+            ' From here on any failure, including the write itself, is reported once the steps
+            ' below have run.
+            On Error Resume Next ' If there is an error, continue
             ' Fields are joined with "~". Loading parses with the same separator, so the two must
             ' match.
             BMdes = SteelBeamToDatabase(MyBM, MyVersion, Project3D.GeneralInfo, "~")
@@ -956,6 +953,7 @@ Public Class FRM_SteelBeam
             FileOpen(fN, dlgSaveFile.FileName, OpenMode.Output)
             PrintLine(fN, BMdes)
             FileClose(fN)
+            If Err.Number <> 0 Then MsgBox(Err.Description, , MyProgName & ": WARNING")
         End If
 
     End Sub
@@ -1067,9 +1065,10 @@ Public Class FRM_SteelBeam
 
     ''' <summary>
     ''' SelectedIndexChanged also fires when code changes the selection, unlike the beam combo's
-    ''' SelectionChangeCommitted.
+    ''' SelectionChangeCommitted. A custom section is left as it is, since its combo is locked.
     ''' </summary>
     Private Sub CBX_Pipe_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CBX_Pipe.SelectedIndexChanged
+        If MyBM.IsCustom Then Exit Sub
         ' SelectedItem is Nothing when the text matches no list item. Typed names therefore go
         ' through the Enter key path instead.
         Dim ui As String = CBX_Pipe.SelectedItem
