@@ -6,6 +6,7 @@ Imports DevExpress.XtraEditors
 Namespace DEEPEX2014
 Partial Public Class FRM_SteelConnectionInstance
     Inherits System.Windows.Forms.Form
+    Private GeometryUpdated As Boolean = True
     Public Sub New(ByRef o As Object, ByRef MyN As Object, ByRef P3 As Object)
         ' This call is required by the designer.
         InitializeComponent()
@@ -55,6 +56,7 @@ Partial Public Class FRM_SteelConnectionInstance
             Else
                 Call GetFRM(C, Me.w3, P3)
             End If
+            If GeometryUpdated = False Then Exit Sub
 
             Call C.RemoveDuplicateWelds()
             ' Because o is ByRef, the caller's reference is swapped for a fresh clone of the
@@ -322,8 +324,8 @@ Partial Public Class FRM_SteelConnectionInstance
                     C.CoverPlateTag = ""
                 End If
         End Select
-        ' Any exception in the geometry rebuild is ignored, so the form values already written to
-        ' C above are kept even if the weld paths are not updated.
+        ' Any exception in the geometry rebuild is reported and the edited connection is not
+        ' accepted.
         Try
             Dim WS As WaleSegment = WaleSegment.ReturnFromTag(P3.WaleSegments, C.WALER_TAG)
             Dim StrutNodes As New List(Of NODE)
@@ -389,7 +391,8 @@ Partial Public Class FRM_SteelConnectionInstance
             Call SteelConnectionGenerator.SetWeldDrawingPathsPlan(C, S, ANG, StartLeft, Project3D.GeneralInfo, WalerAngleRAD, PlateNode, WS, N, P3)
             Call SteelConnectionGenerator.SetFromWalerAndStrut(C, WS, s3, P3.WallPerimeters, P3.NODES, P3.NODES_VAR, StartLeft, False, P3.WaleSegments, Project3D.GeneralInfo, False, P3)
         Catch ex As Exception
-
+            GeometryUpdated = False
+            MsgBox("The connection geometry could not be updated: " & ex.Message)
         End Try
 
     End Sub
