@@ -230,7 +230,9 @@ Public Class FRM_Steelgrids
         With MyS
             Me.TXT_Name.Text = .Name
             Me.Txt_Nbars.Text = .N_of_bars
+            Dim BarName As String = .R.Name
             Me.CBX_Dstrand.Text = .R.D
+            .R.Name = BarName
             Me.TXT_fy.BeginUpdate()
             ' Clearing the selection first lets a Fy that is not among the presets show as text
             ' instead of a stale item.
@@ -571,7 +573,7 @@ Public Class FRM_Steelgrids
             i = Me.MySS1.Count - 1
 
 
-            If (MsgBox(MyMsg, MsgBoxStyle.YesNo, "Warning: Replace section?") = MsgBoxResult.Yes) Then
+            If (MsgBox(MyMsg, MsgBoxStyle.YesNo, "Warning: Replace section?") = MsgBoxResult.Yes) AndAlso i >= 0 Then
                 If Me.LST_Geosynthetics.SelectedIndex >= 0 Then i = Me.LST_Geosynthetics.SelectedIndex
                 MyDB.PassToGeotextile(MySS1(i))
 
@@ -677,7 +679,8 @@ Public Class FRM_Steelgrids
             'check the new name. If not valid, throw an exception to be caught below
             '*********************************************************************
             For i = 0 To Me.LST_Geosynthetics.Items.Count - 1
-                If StrComp(newName, MySSname, CompareMethod.Text) = 0 Then
+                MySSname = Me.LST_Geosynthetics.Items(i)
+                If i <> indexSELECTED AndAlso StrComp(newName, MySSname, CompareMethod.Text) = 0 Then
                     Throw New Exception("This steel strip name already exists. Enter another name.")
                 End If
             Next
@@ -746,6 +749,7 @@ Public Class FRM_Steelgrids
         newValue = sender.text
 
         index = Me.LST_Geosynthetics.SelectedIndex
+        If index < 0 Then Exit Sub
 
         MySS1(index).b = sender.Text
         Me.Txt_Anet.Text = Math.Round((MySS1(index).N_of_bars * Math.PI * (MySS1(index).R.D ^ 2) / 4), 2)
@@ -777,6 +781,7 @@ Public Class FRM_Steelgrids
         newValue = sender.text
 
         index = Me.LST_Geosynthetics.SelectedIndex
+        If index < 0 Then Exit Sub
 
         MySS1(index).St = sender.Text
 
@@ -803,6 +808,7 @@ Public Class FRM_Steelgrids
         newValue = sender.text
 
         index = Me.LST_Geosynthetics.SelectedIndex
+        If index < 0 Then Exit Sub
 
         MySS1(index).Ec = sender.Text
         Me.Txt_Ac.Text = Math.Round((MySS1(index).b * MySS1(index).Ec), 2)
@@ -834,6 +840,7 @@ Public Class FRM_Steelgrids
         newValue = sender.text
 
         index = Me.LST_Geosynthetics.SelectedIndex
+        If index < 0 Then Exit Sub
 
         MySS1(index).Fy = sender.Text
 
@@ -864,6 +871,7 @@ Public Class FRM_Steelgrids
         newValue = sender.text
 
         index = Me.LST_Geosynthetics.SelectedIndex
+        If index < 0 Then Exit Sub
         ID = Me.CBX_Dstrand.SelectedIndex
 
         MySS1(index).R.D = sender.text
@@ -903,6 +911,7 @@ Public Class FRM_Steelgrids
         newValue = sender.text
 
         index = Me.LST_Geosynthetics.SelectedIndex
+        If index < 0 Then Exit Sub
 
         ' Int drops the fraction toward negative infinity, so "3.7" is stored as 3 bars.
         sender.Text = Int(sender.TExt)
@@ -935,6 +944,7 @@ Public Class FRM_Steelgrids
         newValue = sender.text
 
         index = Me.LST_Geosynthetics.SelectedIndex
+        If index < 0 Then Exit Sub
 
         MySS1(index).E = sender.Text
 
