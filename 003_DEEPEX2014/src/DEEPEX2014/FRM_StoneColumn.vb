@@ -29,10 +29,9 @@ Public Class FRM_StoneColumn
             'Set matchAll values for initial stone columns
             If CHK_MatchALL.Checked Then
                 For Each SC In DS.StoneColumns
-                    ' Columns are told apart by x only, so any other column at the same x is
-                    ' skipped too. The others keep their own x and z, but still take this stage
-                    ' activation.
-                    If SC.x <> o.x Then
+                    ' The edited column itself is skipped. The others keep their own x and z,
+                    ' but still take this stage activation.
+                    If Not ReferenceEquals(SC, o) Then
                         GetFRM(SC, iST, DS, False)
                     End If
                 Next
@@ -90,9 +89,8 @@ Public Class FRM_StoneColumn
         iSoil = Math.Min(iSoil, Project3D.Soils.Count - 1)
         CBX_SOILTYPE.SelectedIndex = iSoil - 1
 
-        ' Skipped for -1 from the basic constructor and also for stage 0, which leaves the box
-        ' unchecked.
-        If iST > 0 Then
+        ' Skipped for -1 from the basic constructor.
+        If iST >= 0 Then
             CHK_IsActive.Checked = o.MyZone.GetActiveState(iST)
         End If
     End Sub
@@ -148,6 +146,11 @@ Public Class FRM_StoneColumn
         Next
     End Sub
     Private Sub BTNOk_Click(sender As Object, e As EventArgs) Handles BTNOk.Click
+        If Not (IsNumeric(TXT_L.Text) AndAlso IsNumeric(TXT_S.Text) AndAlso IsNumeric(TXT_UserPercent.Text) AndAlso
+                IsNumeric(TXT_X.Text) AndAlso IsNumeric(TXT_Z.Text) AndAlso IsNumeric(TXT_D.Text)) Then
+            MsgBox("Please enter a number in each box.")
+            Return
+        End If
         GetVals = True
         ' Hide, not Close, so the constructor can still read the controls after ShowDialog
         ' returns.
