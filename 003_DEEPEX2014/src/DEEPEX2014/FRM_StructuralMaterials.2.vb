@@ -126,43 +126,43 @@ Partial Public Class FRM_StructuralMaterials
           LST_CONC.SelectedIndex = 0
           LST_STL.SelectedIndex = nMat
           LST_REB.SelectedIndex = 0
-          LST_User.SelectedIndex = 0
-          LST_WOOD.SelectedIndex = 0
+          LST_User.SelectedIndex = If(LST_User.Items.Count > 0, 0, -1)
+          LST_WOOD.SelectedIndex = If(LST_WOOD.Items.Count > 0, 0, -1)
           LST_GFRP.SelectedIndex = 0
         Case 1
           LST_CONC.SelectedIndex = nMat
           LST_STL.SelectedIndex = 0
           LST_REB.SelectedIndex = 0
-          LST_User.SelectedIndex = 0
-          LST_WOOD.SelectedIndex = 0
+          LST_User.SelectedIndex = If(LST_User.Items.Count > 0, 0, -1)
+          LST_WOOD.SelectedIndex = If(LST_WOOD.Items.Count > 0, 0, -1)
           LST_GFRP.SelectedIndex = 0
         Case 2
           LST_CONC.SelectedIndex = 0
           LST_STL.SelectedIndex = 0
           LST_REB.SelectedIndex = nMat
-          LST_User.SelectedIndex = 0
-          LST_WOOD.SelectedIndex = 0
+          LST_User.SelectedIndex = If(LST_User.Items.Count > 0, 0, -1)
+          LST_WOOD.SelectedIndex = If(LST_WOOD.Items.Count > 0, 0, -1)
           LST_GFRP.SelectedIndex = 0
         Case 3
           LST_CONC.SelectedIndex = 0
           LST_STL.SelectedIndex = 0
           LST_REB.SelectedIndex = 0
           LST_User.SelectedIndex = nMat
-          LST_WOOD.SelectedIndex = 0
+          LST_WOOD.SelectedIndex = If(LST_WOOD.Items.Count > 0, 0, -1)
           LST_GFRP.SelectedIndex = 0
         Case 4
           LST_CONC.SelectedIndex = 0
           LST_STL.SelectedIndex = 0
           LST_REB.SelectedIndex = 0
-          LST_User.SelectedIndex = 0
+          LST_User.SelectedIndex = If(LST_User.Items.Count > 0, 0, -1)
           LST_WOOD.SelectedIndex = nMat
           LST_GFRP.SelectedIndex = 0
         Case 5
           LST_CONC.SelectedIndex = 0
           LST_STL.SelectedIndex = 0
           LST_REB.SelectedIndex = 0
-          LST_User.SelectedIndex = 0
-          LST_WOOD.SelectedIndex = 0
+          LST_User.SelectedIndex = If(LST_User.Items.Count > 0, 0, -1)
+          LST_WOOD.SelectedIndex = If(LST_WOOD.Items.Count > 0, 0, -1)
           LST_GFRP.SelectedIndex = nMat
       End Select
     Catch ex As Exception
