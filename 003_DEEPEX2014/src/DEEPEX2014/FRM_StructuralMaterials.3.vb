@@ -141,6 +141,7 @@ Partial Public Class FRM_StructuralMaterials
                     If OptRemoveTabs = True Then
                         TabCon.TabPages.Remove(Tab_Concrete)
                         TabCon.TabPages.Remove(Tab_Rebar)
+                        TabCon.TabPages.Remove(TabPage1)
                         TabCon.TabPages.Remove(TabPageGFRP)
                     End If
                 Case 1 'conc
@@ -174,6 +175,13 @@ Partial Public Class FRM_StructuralMaterials
                     LST_REB.SelectedIndex = 0
                     LST_User.SelectedIndex = nMat
                     LST_WOOD.SelectedIndex = 0
+                    If OptRemoveTabs = True Then
+                        TabCon.TabPages.Remove(Tab_Concrete)
+                        TabCon.TabPages.Remove(Tab_Steel)
+                        TabCon.TabPages.Remove(Tab_Rebar)
+                        TabCon.TabPages.Remove(TabPage1)
+                        TabCon.TabPages.Remove(TabPageGFRP)
+                    End If
                 Case 4
                     LST_CONC.SelectedIndex = 0
                     LST_STL.SelectedIndex = 0
@@ -203,8 +211,8 @@ Partial Public Class FRM_StructuralMaterials
         Catch ex As Exception
 
         End Try
-        ' The user tab is removed for every page whenever OptRemoveTabs is set.
-        If OptRemoveTabs = True Then
+        ' The user tab is removed for every page except the user page whenever OptRemoveTabs is set.
+        If OptRemoveTabs = True And nPage1 <> 3 Then
             TabCon.TabPages.Remove(Tab_User)
         End If
 
@@ -290,7 +298,7 @@ Partial Public Class FRM_StructuralMaterials
                 DGR_Steel.Rows.Add()
                 DGR_Steel.Rows(I).HeaderCell.Value = I.ToString
                 DGR_Steel.Item(0, I).Value = M(I).Name
-                DGR_Steel.Item(1, I).Value = M(I).Ft
+                DGR_Steel.Item(1, I).Value = M(I).Ft(0)
                 DGR_Steel.Item(2, I).Value = M(I).E
                 DGR_Steel.Item(3, I).Value = M(I).g
             Next
@@ -472,7 +480,7 @@ Partial Public Class FRM_StructuralMaterials
         ReDim Preserve MSindex(0 To n)
         ' The new material starts from the last one in the list. With upper bound 2 it becomes
         ' entry 3, named "Steel 3". The grid row index is taken to equal the array position.
-        Msteel(n) = Msteel(m)
+        Copy_Material(Msteel(m), Msteel(n))
         ' A new row's index entry is -1, marking a material with no original position in the
         ' project array. Loaded entries keep the position they were read from.
         MSindex(n) = -1
@@ -490,7 +498,7 @@ Partial Public Class FRM_StructuralMaterials
         Try
             DGR_Steel.Rows(i).HeaderCell.Value = i.ToString
             DGR_Steel.Item(0, i).Value = M.Name
-            DGR_Steel.Item(1, i).Value = M.Ft
+            DGR_Steel.Item(1, i).Value = M.Ft(0)
             DGR_Steel.Item(2, i).Value = M.E
             DGR_Steel.Item(3, i).Value = M.g
         Catch ex As Exception
@@ -518,21 +526,21 @@ Partial Public Class FRM_StructuralMaterials
                     End If
                     DGR_Steel.Item(c, r).Value = sVal
                 Case 1
-                    N = CDbl(sVal)
+                    N = CDbl(e.FormattedValue)
                     If N < dl Then
                         e.Cancel = True
                         Throw New Exception()
                     End If
 
                 Case 2
-                    N = CDbl(sVal)
+                    N = CDbl(e.FormattedValue)
                     If N < dl Then
                         e.Cancel = True
                         Throw New Exception()
                     End If
 
                 Case 3
-                    N = CDbl(sVal)
+                    N = CDbl(e.FormattedValue)
                     If N < dl Then
                         e.Cancel = True
                         Throw New Exception()
@@ -541,6 +549,9 @@ Partial Public Class FRM_StructuralMaterials
             End Select
 
             r = r
+        Catch ex As InvalidCastException
+            ' The empty new-row line is passed through, not refused.
+            If Not DGR_Steel.Rows(r).IsNewRow Then e.Cancel = True
         Catch ex As Exception
 
         End Try
@@ -576,9 +587,9 @@ Partial Public Class FRM_StructuralMaterials
 
     Private Sub DGR_Steel_UserDeletingRow(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewRowCancelEventArgs) Handles DGR_Steel.UserDeletingRow
         Try
-            ' Deletion is cancelled when Rows.Count - 1 is zero or less. Otherwise the material
+            ' Deletion is cancelled when only one material remains. Otherwise the material
             ' and its index entry are removed at the same position so the two arrays stay aligned.
-            Dim n As Integer = sender.Rows.Count - 1
+            Dim n As Integer = Msteel.GetUpperBound(0)
             If n > 0 Then
                 n = e.Row.Index
                 Delete_Material(Msteel, n)
@@ -605,7 +616,7 @@ Partial Public Class FRM_StructuralMaterials
         ' the arrays are left alone, and the last grid row is removed once the grid has ten or
         ' more rows.
         If m >= 8 Then
-            m = (DGR_SteelM.Rows.Count - 1)
+            m = (DGR_SteelM.Rows.Count - 2)
             If m > 8 Then
                 DGR_SteelM.Rows.RemoveAt(m)
             End If
