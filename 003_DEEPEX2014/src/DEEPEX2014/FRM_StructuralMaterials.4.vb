@@ -22,14 +22,13 @@ Partial Public Class FRM_StructuralMaterials
         Try
             ' Skip validation while the grids are being filled from code. The import handler sets
             ' this flag around Update_STL_Panel so the values it loads are not re-checked.
-            If GridsAreUpdatingB = True Then Exit Sub
+            ' The blank row for new entries is left unchecked, as it has no material yet.
+            If GridsAreUpdatingB = True OrElse sender.Rows(e.RowIndex).IsNewRow Then Exit Sub
             Dim ISeleted As Integer = LST_STL.SelectedIndex
             iC = e.ColumnIndex
             iR = e.RowIndex
-            ' The cell is read through the sender's late-bound default indexer. An empty cell
-            ' makes ToString throw, and the outer Catch then ends the handler with the edit
-            ' accepted.
-            InputValue = sender(iC, iR).Value.ToString()
+            ' The text being entered is read from the event's formatted value.
+            InputValue = e.FormattedValue.ToString()
             Select Case iC
                 Case 0
                     ' A value that does not convert to a number is not rejected. The cell is reset
@@ -216,7 +215,7 @@ Partial Public Class FRM_StructuralMaterials
 
 
             'InputValue
-            InputValue = sender(iC, iR).Value.ToString()
+            InputValue = e.FormattedValue.ToString()
             Select Case iC
                 Case 0
                     If InputValue = "" Then InputValue = " "
@@ -344,8 +343,9 @@ Partial Public Class FRM_StructuralMaterials
         Try
             iC = e.ColumnIndex
             iR = e.RowIndex
+            If sender.Rows(iR).IsNewRow Then Exit Sub
             'InputValue
-            InputValue = sender(iC, iR).Value.ToString()
+            InputValue = e.FormattedValue.ToString()
             Select Case iC
                 Case 0
                     ' An empty name is written back as a single space, so the name cell is never
@@ -400,6 +400,7 @@ Partial Public Class FRM_StructuralMaterials
 
             iR = iR
         Catch ex As Exception
+            If iR >= 0 AndAlso iR <= Mconc.GetUpperBound(0) Then Update_DGR_ConcRow(Mconc(iR), iR)
 
         End Try
 
@@ -491,7 +492,7 @@ Partial Public Class FRM_StructuralMaterials
 
         Try
             Me.DGR_Steel.Item(0, LayN).Value = Msteel(LayN).Name
-            Me.DGR_Steel.Item(1, LayN).Value = Msteel(LayN).Ft
+            Me.DGR_Steel.Item(1, LayN).Value = If(Msteel(LayN).Ft Is Nothing OrElse Msteel(LayN).Ft.Length = 0, Nothing, CObj(Msteel(LayN).Ft(0)))
             Me.DGR_Steel.Item(2, LayN).Value = Msteel(LayN).E
             Me.DGR_Steel.Item(3, LayN).Value = Msteel(LayN).g
         Catch ex As Exception
@@ -532,17 +533,18 @@ Partial Public Class FRM_StructuralMaterials
         Try
             Imported = Material_fromSteelWDatabase(CBX_SteelMat.Text, tempDataFile, Msteel(M), Project3D.GeneralInfo.UnitSystem)
 
-            ' The list item is added only if the import did not throw.
+            ' The list item is added here, or in the Catch when the import throws.
             LST_STL.Items.Add(Msteel(M).Name)
         Catch ex As Exception
             MsgBox(ex.ToString, , "ERROR: IMPORTING Steel material from database")
             Imported = False
+            LST_STL.Items.Add(If(Msteel(M).Name = "", CStr(M), Msteel(M).Name))
         End Try
         Try
             ' Row M may not exist yet, so a failure here is swallowed and the values are written
             ' again after Rows.Add.
             Me.DGR_Steel.Item(0, M).Value = Msteel(M).Name
-            Me.DGR_Steel.Item(1, M).Value = Msteel(M).Ft
+            Me.DGR_Steel.Item(1, M).Value = If(Msteel(M).Ft Is Nothing OrElse Msteel(M).Ft.Length = 0, Nothing, CObj(Msteel(M).Ft(0)))
             Me.DGR_Steel.Item(2, M).Value = Msteel(M).E
             Me.DGR_Steel.Item(3, M).Value = Msteel(M).g
         Catch ex As Exception
@@ -553,7 +555,7 @@ Partial Public Class FRM_StructuralMaterials
 
         'Update datagrid
         Me.DGR_Steel.Item(0, M).Value = Msteel(M).Name
-        Me.DGR_Steel.Item(1, M).Value = Msteel(M).Ft
+        Me.DGR_Steel.Item(1, M).Value = If(Msteel(M).Ft Is Nothing OrElse Msteel(M).Ft.Length = 0, Nothing, CObj(Msteel(M).Ft(0)))
         Me.DGR_Steel.Item(2, M).Value = Msteel(M).E
         Me.DGR_Steel.Item(3, M).Value = Msteel(M).g
         Update_STL_Panel(Msteel(M))
