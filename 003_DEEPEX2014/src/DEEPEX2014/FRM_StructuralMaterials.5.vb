@@ -59,9 +59,9 @@ Partial Public Class FRM_StructuralMaterials
         End Try
     End Sub
     ''' <summary>
-    ''' The selected rebar is overwritten in place. Each step has its own Try, so the panel and list
-    ''' are refreshed from Mrebar(Ind) even when the database read fails. If nothing is chosen in
-    ''' the grade box, Ind is never assigned and keeps its default of 0.
+    ''' The selected rebar is overwritten in place. Each step has its own Try. If the database read
+    ''' fails, or nothing is chosen in the grade box, an error is shown and the panel and list are
+    ''' left as they are.
     ''' </summary>
     Private Sub BTN_Import_RebarSteel_Click(sender As System.Object, e As System.EventArgs) Handles BTN_Import_RebarSteel.Click
         'IMPORT FROMG DATABASE RIEBAR MATET
@@ -76,6 +76,8 @@ Partial Public Class FRM_StructuralMaterials
             StandardIndex = Math.Max(StandardIndex, 0)
             ReinforcementMaterials_GetFromDataBase(Sname, StandardIndex, Project3D.GeneralInfo, Mrebar(Ind))
         Catch ex As Exception
+            MsgBox(ex.ToString, , "ERROR: IMPORTING Rebar material from database")
+            Exit Sub
         End Try
         'Update panel
         Try
@@ -105,6 +107,8 @@ Partial Public Class FRM_StructuralMaterials
             StandardIndex = Math.Max(StandardIndex, 0)
             ConcreteMaterials_GetFromDataBase(Sname, StandardIndex, Project3D.GeneralInfo, Mconc(Ind))
         Catch ex As Exception
+            MsgBox(ex.ToString, , "ERROR: IMPORTING Concrete material from database")
+            Exit Sub
         End Try
         'Update panel
         Try
@@ -123,7 +127,7 @@ Partial Public Class FRM_StructuralMaterials
         Dim StandardIndex As Integer
         Dim i As Integer
         Try
-            StandardIndex = CBX_Conc.SelectedIndex
+            StandardIndex = CBX_ConcStandard.SelectedIndex
         Catch ex As Exception
             StandardIndex = 0
         End Try
@@ -133,7 +137,7 @@ Partial Public Class FRM_StructuralMaterials
         Dim OUT_OK As Boolean
         Try
             Sname = CBX_Conc.Text
-            OUT_OK = ConcreteMaterials_GetFromDataBase(Sname, CBX_ConcStandard.SelectedIndex, Project3D.GeneralInfo, MyMat)
+            OUT_OK = ConcreteMaterials_GetFromDataBase(Sname, StandardIndex, Project3D.GeneralInfo, MyMat)
         Catch ex As Exception
             MsgBox(ex.ToString, , "ERROR: IMPORTING Concrete material from database")
             OUT_OK = False
@@ -172,7 +176,7 @@ Partial Public Class FRM_StructuralMaterials
                 ReDim Preserve MCindex(i)
                 ReDim Preserve Mconc(i)
                 MCindex(i) = -1
-                Mconc(i) = Mconc(i - 1)
+                Copy_Material(Mconc(i - 1), Mconc(i))
                 Mconc(i).Name = "New conc " & i
                 LST_CONC.Items.Add(Mconc(i).Name)
                 ' Setting SelectedIndex raises SelectedIndexChanged, which shows the new material
@@ -184,7 +188,7 @@ Partial Public Class FRM_StructuralMaterials
                 ReDim Preserve Mrebar(i)
                 ReDim Preserve MRindex(i)
                 MRindex(i) = -1
-                Mrebar(i) = Mrebar(i - 1)
+                Copy_Material(Mrebar(i - 1), Mrebar(i))
                 Mrebar(i).Name = "New rebar " & i
                 LST_REB.Items.Add(Mrebar(i).Name)
                 LST_REB.SelectedIndex = i
@@ -194,7 +198,7 @@ Partial Public Class FRM_StructuralMaterials
                 ReDim Preserve Msteel(i)
                 ReDim Preserve MSindex(i)
                 MSindex(i) = -1
-                Msteel(i) = Msteel(i - 1)
+                Copy_Material(Msteel(i - 1), Msteel(i))
                 Msteel(i).Name = "New steel " & i
                 LST_STL.Items.Add(Msteel(i).Name)
                 LST_STL.SelectedIndex = i
@@ -204,7 +208,7 @@ Partial Public Class FRM_StructuralMaterials
                 ReDim Preserve Muser(i)
                 ReDim Preserve MUindex(i)
                 MUindex(i) = -1
-                Muser(i) = Muser(i - 1)
+                Copy_Material(Muser(i - 1), Muser(i))
                 Muser(i).Name = "New user mat" & i
                 LST_User.Items.Add(Muser(i).Name)
                 LST_User.SelectedIndex = i
@@ -214,7 +218,7 @@ Partial Public Class FRM_StructuralMaterials
                 ReDim Preserve Mwood(i)
                 ReDim Preserve MWindex(i)
                 MWindex(i) = -1
-                Mwood(i) = Mwood(i - 1)
+                Copy_Material(Mwood(i - 1), Mwood(i))
                 Mwood(i).Name = "New timber mat" & i
                 LST_WOOD.Items.Add(Mwood(i).Name)
                 LST_WOOD.SelectedIndex = i
@@ -397,7 +401,7 @@ Partial Public Class FRM_StructuralMaterials
         Dim StandardIndex As Integer
         Dim i As Integer
         Try
-            StandardIndex = CBX_RebarSteel.SelectedIndex
+            StandardIndex = CBX_RebarStandard.SelectedIndex
         Catch ex As Exception
             StandardIndex = 0
         End Try
@@ -407,7 +411,7 @@ Partial Public Class FRM_StructuralMaterials
         Dim OUT_OK As Boolean
         Try
             Sname = CBX_RebarSteel.Text
-            OUT_OK = ReinforcementMaterials_GetFromDataBase(Sname, CBX_RebarStandard.SelectedIndex, Project3D.GeneralInfo, MyMat)
+            OUT_OK = ReinforcementMaterials_GetFromDataBase(Sname, StandardIndex, Project3D.GeneralInfo, MyMat)
         Catch ex As Exception
             MsgBox(ex.ToString, , "ERROR: IMPORTING Concrete material from database")
             OUT_OK = False
