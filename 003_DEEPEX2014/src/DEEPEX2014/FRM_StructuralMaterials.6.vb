@@ -11,9 +11,10 @@ Namespace DEEPEX2014
 
             Try
                 MyCol = e.ColumnIndex : MyRow = e.RowIndex
-                ' If the cell holds no value, ToString throws and the empty catch accepts the edit
-                ' unchecked.
-                MyText = sender(MyCol, MyRow).Value.ToString
+                ' The blank row for new entries is left unchecked until the user types in it.
+                If sender.Rows(MyRow).IsNewRow Then Exit Try
+                ' The edited text is read from the formatted value, not the stored cell value.
+                MyText = e.FormattedValue.ToString
 
                 Select Case MyCol
                     Case 0
@@ -21,10 +22,9 @@ Namespace DEEPEX2014
                         If MyText = "" Then MyText = " "
                         Me.DGV_GFRP(MyCol, MyRow).Value = MyText
                     Case 1
-                        ' Text that CDbl cannot read throws before Cancel is set, so only a parsed
-                        ' negative value is refused. Zero passes.
-                        MyValue = CDbl(MyText)
-                        If MyValue < MyMinValue Then
+                        ' Text that cannot be read as a number, or a negative value, is refused.
+                        ' Zero passes.
+                        If Not Double.TryParse(MyText, MyValue) OrElse MyValue < MyMinValue Then
                             e.Cancel = True
                             ' Cancel is already set, which keeps the user in the cell. The throw
                             ' only jumps to the catch.
