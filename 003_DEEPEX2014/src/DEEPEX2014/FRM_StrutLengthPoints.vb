@@ -24,7 +24,7 @@ Public Class FRM_StrutLengthPoints
         InitializeComponent()
         ' Add any initialization after the InitializeComponent() call.
         InitFormLocale(Me)
-        COL_FixityMode.HeaderText = COL_FixityMode.HeaderText & " (" & Project3D.GeneralInfo.UnitL & ")"
+        COL_POS.HeaderText = COL_POS.HeaderText & " (" & Project3D.GeneralInfo.UnitL & ")"
 
         ' Saved so that cancelling puts the point counter back as it was before the dialog opened.
         OrigStrptNextItem = Project3D.CounterNextStrutLengthPoint
@@ -65,11 +65,15 @@ Public Class FRM_StrutLengthPoints
             S2.Add(S)
         End If
     End Sub
+    Private DeletingRowIndex As Integer
+    Private Sub DGV_UserDeletingRow(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DGV.UserDeletingRow
+        DeletingRowIndex = e.Row.Index
+    End Sub
     Private Sub DGV_UserDeletedRow(sender As Object, e As DataGridViewRowEventArgs) Handles DGV.UserDeletedRow
         If IsUpdating Then
         Else
             Dim n As Integer
-            n = e.Row.Index
+            n = DeletingRowIndex
             S2.RemoveAt(n)
 
         End If
