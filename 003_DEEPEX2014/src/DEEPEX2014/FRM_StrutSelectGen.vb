@@ -28,7 +28,8 @@ Public Class FRM_StrutSelectGen
             ' section is not found, the existing selection stays.
             SECindex = CBX_STRUTS.SelectedIndex
             If RB_NEW.Checked Then Call GenNewStrut()
-            Lu = TXT_L.Text
+            Dim newLu As Double
+            If Double.TryParse(TXT_L.Text, newLu) Then Lu = newLu
             ConfigType = CBX_DIAG_CONFIG.SelectedIndex
         End If
 
