@@ -192,6 +192,13 @@ Public Class FRM_StrutTransition
 
     Private Sub BTNOk_Click(sender As Object, e As EventArgs) Handles BTNOk.Click
         ' Hide ends ShowDialog in the constructor, which then reads GetVals.
+        ' The boxes are read into a scratch object first, so a bad box keeps the dialog open.
+        Try
+            GetFRM(New StrutTransition)
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, MyProgName & ":  Note")
+            Exit Sub
+        End Try
         GetVals = True
         Hide()
 
@@ -217,9 +224,8 @@ Public Class FRM_StrutTransition
             ' File number 189 is also used by the load handler. FileClose first releases it if it
             ' is still open.
             Dim file As Integer = 189
-            ' From here on, errors do not stop the save. A field that fails to parse keeps the
-            ' value of a new StrutTransition.
-            On Error Resume Next
+            ' From here on, any error stops the save and is reported to the user.
+            On Error GoTo SaveFailed
             ' A fresh object is written, so saving never changes the caller's transition.
             Dim s As New StrutTransition
             GetFRM(s)
@@ -235,6 +241,11 @@ Public Class FRM_StrutTransition
             FileClose(file)
 
         End If
+        Exit Sub
+
+SaveFailed:
+        FileClose(189)
+        MsgBox(Err.Description, MsgBoxStyle.OkOnly, MyProgName & ":  Note")
 
     End Sub
 
