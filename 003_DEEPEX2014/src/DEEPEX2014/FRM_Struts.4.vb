@@ -60,6 +60,7 @@ Partial Public Class FRM_Struts
                 Dim nNew As Double = sender.text
                 ' This is an exact Double comparison, so "100" and "100.0" count as unchanged.
                 If nOLD <> nNew Then
+                    CalculateMsg = MSG_ResetCalculation(IsCalculated)
                     If CalculateMsg = False Then
                         ' Cancelling keeps focus in the box and skips the Validated handler, so
                         ' MyST1 is not updated.
@@ -103,6 +104,7 @@ Partial Public Class FRM_Struts
                 Dim nOLD As Double = Project3D.Struts(nIndex).BM.D
                 Dim nNew As Double = sender.text
                 If nOLD <> nNew Then
+                    CalculateMsg = MSG_ResetCalculation(IsCalculated)
                     If CalculateMsg = False Then
                         e.Cancel = True
                     Else
@@ -210,10 +212,10 @@ Partial Public Class FRM_Struts
         MyST1(nIndex).Fmax = sender.Text
         Try
 
-            ' When Fmax is lowered below Fall, Fall is scaled from its own old value, not from
-            ' Fmax. For example, Fall = 150 and Fmax = 120 give Fall = 100.5.
+            ' When Fmax is lowered below Fall, Fall is scaled from the new Fmax. For example,
+            ' Fall = 150 and Fmax = 120 give Fall = 80.4.
             If MyST1(nIndex).Fall > MyST1(nIndex).Fmax Then
-                MyST1(nIndex).Fall = Math.Round(MyST1(nIndex).Fall * 0.67, 2)
+                MyST1(nIndex).Fall = Math.Round(MyST1(nIndex).Fmax * 0.67, 2)
                 TXT_Fall.Text = MyST1(nIndex).Fall
             End If
 
@@ -245,6 +247,7 @@ Partial Public Class FRM_Struts
                 Dim nOLD As Double = Project3D.Struts(nIndex).BM.E
                 Dim nNew As Double = sender.text
                 If nOLD <> nNew Then
+                    CalculateMsg = MSG_ResetCalculation(IsCalculated)
                     If CalculateMsg = False Then
                         e.Cancel = True
                     Else
@@ -278,6 +281,7 @@ Partial Public Class FRM_Struts
                 Dim nOLD As Double = Project3D.Struts(nIndex).BM.Ixx
                 Dim nNew As Double = sender.text
                 If nOLD <> nNew Then
+                    CalculateMsg = MSG_ResetCalculation(IsCalculated)
                     If CalculateMsg = False Then
                         e.Cancel = True
                     Else
@@ -311,6 +315,7 @@ Partial Public Class FRM_Struts
                 Dim nOLD As Double = Project3D.Struts(nIndex).BM.Iyy
                 Dim nNew As Double = sender.text
                 If nOLD <> nNew Then
+                    CalculateMsg = MSG_ResetCalculation(IsCalculated)
                     If CalculateMsg = False Then
                         e.Cancel = True
                     Else
@@ -345,6 +350,7 @@ Partial Public Class FRM_Struts
                 Dim nOLD As Double = Project3D.Struts(nIndex).BM.k
                 Dim nNew As Double = sender.text
                 If nOLD <> nNew Then
+                    CalculateMsg = MSG_ResetCalculation(IsCalculated)
                     If CalculateMsg = False Then
                         e.Cancel = True
                     Else
@@ -379,6 +385,7 @@ Partial Public Class FRM_Struts
                 Dim nOLD As Double = Project3D.Struts(nIndex).BM.Sxx
                 Dim nNew As Double = sender.text
                 If nOLD <> nNew Then
+                    CalculateMsg = MSG_ResetCalculation(IsCalculated)
                     If CalculateMsg = False Then
                         e.Cancel = True
                     Else
@@ -413,6 +420,7 @@ Partial Public Class FRM_Struts
                 Dim nOLD As Double = Project3D.Struts(nIndex).BM.Syy
                 Dim nNew As Double = sender.text
                 If nOLD <> nNew Then
+                    CalculateMsg = MSG_ResetCalculation(IsCalculated)
                     If CalculateMsg = False Then
                         e.Cancel = True
                     Else
@@ -448,6 +456,7 @@ Partial Public Class FRM_Struts
                 Dim nOLD As Double = Project3D.Struts(nIndex).BM.tf
                 Dim nNew As Double = sender.text
                 If nOLD <> nNew Then
+                    CalculateMsg = MSG_ResetCalculation(IsCalculated)
                     If CalculateMsg = False Then
                         e.Cancel = True
                     Else
@@ -492,6 +501,7 @@ Partial Public Class FRM_Struts
                 End If
                 Dim nNew As Double = sender.text
                 If nOLD <> nNew Then
+                    CalculateMsg = MSG_ResetCalculation(IsCalculated)
                     If CalculateMsg = False Then
                         e.Cancel = True
                     Else
@@ -526,6 +536,7 @@ Partial Public Class FRM_Struts
         '    Change the Color property to the dialog box.
         MyColorDialog.ShowDialog()
         BTN_FreeColor.BackColor = MyColorDialog.Color
+        MyColorDialog.Dispose()
         MyST1(nIndex).MyColor = BTN_FreeColor.BackColor
 
     End Sub
