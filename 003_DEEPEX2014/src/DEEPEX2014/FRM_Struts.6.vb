@@ -105,10 +105,10 @@ Partial Public Class FRM_Struts
                 MyST1(Pos).Name = HSS_Name
             End If
             UpdateStrutForm(MyST1(Pos))
-            ' The list entry and name box show the section name here whether or not the rename was
-            ' accepted.
-            LST_Struts.Items(Pos) = HSS_Name
-            TXT_Name.Text = HSS_Name
+            ' The list entry and name box show the strut's name, which is the section name only
+            ' when the rename was accepted.
+            LST_Struts.Items(Pos) = MyST1(Pos).Name
+            TXT_Name.Text = MyST1(Pos).Name
 
         Catch ex As Exception
 
@@ -134,6 +134,7 @@ Partial Public Class FRM_Struts
         ' Enter commits the typed name through the same lookup as a catalogue pick.
         If e.KeyChar = Chr(13) Then
             pos = LST_Struts.SelectedIndex
+            If pos < 0 Then Exit Sub
             ' Section is stored before the lookup, so it keeps the typed name even when the lookup
             ' fails.
             MyST1(pos).BM.Section = HSS_Name
@@ -145,8 +146,8 @@ Partial Public Class FRM_Struts
             If okHSS Then
                 MOD_Struts.Pass_Beam_To_Strut(w, MyST1(pos))
                 UpdateStrutForm(MyST1(pos))
-                LST_Struts.Items(pos) = HSS_Name
-                TXT_Name.Text = HSS_Name
+                LST_Struts.Items(pos) = MyST1(pos).Name
+                TXT_Name.Text = MyST1(pos).Name
             End If
         Else
             HSS_Name = HSS_Name
@@ -164,6 +165,7 @@ Partial Public Class FRM_Struts
         dlg.AddExtension = True
 
         pos = LST_Struts.SelectedIndex
+        If pos < 0 Then Exit Sub
 
         dlg.FileName = MyST1(pos).Name
         dlg.InitialDirectory = ModMain.ParentDirectory & "TXTdata\StrutDatabase"
@@ -174,6 +176,7 @@ Partial Public Class FRM_Struts
             Const intResults = 189
             On Error Resume Next
             FileClose(intResults)
+            Err.Clear()
 
             ' The load handler passes the same "~" to StrutFromDatabase. Both sides must agree for
             ' saved files to read back.
@@ -183,6 +186,7 @@ Partial Public Class FRM_Struts
             FileOpen(intResults, dlg.FileName, OpenMode.Output)
             PrintLine(intResults, Resp)
             FileClose(intResults)
+            If Err.Number <> 0 Then MsgBox("Strut section could not be saved: " & Err.Description, , ModMain.MyProgName & ":  Note")
         End If
 
 
@@ -283,6 +287,7 @@ Partial Public Class FRM_Struts
                 Dim pos As Integer = LST_Struts.SelectedIndex
                 Dim oldVal As Double = Project3D.Struts(pos).BM.rX
                 Dim newVal As Double = CDbl(sender.text)
+                If oldVal <> newVal Then changeAccepted = MSG_ResetCalculation(IsCalculated)
                 ' An unchanged value passes and keeps the calculation valid.
                 If oldVal = newVal Then
                 ElseIf changeAccepted = False Then
@@ -322,6 +327,7 @@ Partial Public Class FRM_Struts
 
                 Dim oldVal As Double = Project3D.Struts(pos).BM.rY
                 Dim newVal As Double = CDbl(sender.text)
+                If oldVal <> newVal Then changeAccepted = MSG_ResetCalculation(IsCalculated)
                 If oldVal = newVal Then
                 ElseIf changeAccepted = False Then
                     e.Cancel = True
@@ -360,6 +366,7 @@ Partial Public Class FRM_Struts
                 Dim pos As Integer = LST_Struts.SelectedIndex
                 Dim oldVal As Double = Project3D.Struts(pos).BM.rT
                 Dim newVal As Double = CDbl(sender.text)
+                If oldVal <> newVal Then changeAccepted = MSG_ResetCalculation(IsCalculated)
                 If oldVal = newVal Then
                 ElseIf changeAccepted = False Then
                     e.Cancel = True
@@ -397,6 +404,7 @@ Partial Public Class FRM_Struts
                 Dim pos As Integer = LST_Struts.SelectedIndex
                 Dim oldVal As Double = Project3D.Struts(pos).BM.Cw
                 Dim newVal As Double = CDbl(sender.text)
+                If oldVal <> newVal Then changeAccepted = MSG_ResetCalculation(IsCalculated)
                 If oldVal = newVal Then
                 ElseIf changeAccepted = False Then
                     e.Cancel = True
