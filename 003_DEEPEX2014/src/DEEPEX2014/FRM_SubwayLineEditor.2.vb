@@ -99,7 +99,9 @@ Partial Public Class FRM_SubwayLineEditor
             ' Combo index is the material type plus one, for example index 0 gives -1 and index 3
             ' gives 2.
             o.MAT_TYPE = Me.CBX_MAT.SelectedIndex - 1
-            o.SegmentTypLength = CDbl(Me.TXT_SegmentLength.Text)
+            GetTextBox(Me.TXT_SegmentLength, 0.0, True, o.SegmentTypLength, False)
+            ' "Omitted" (-1) would never end the damage sampling loop; 0 asks for the automatic step.
+            If o.SegmentTypLength < 0 Then o.SegmentTypLength = 0
             GetTextBox(Me.TXT_Condition, 0.0, False, o.PercentCondition, False)
             ' Item 0 is "Automatic Selection" and gives an empty tag; item n maps to
             ' UtilityDamageProfiles(n - 1).
