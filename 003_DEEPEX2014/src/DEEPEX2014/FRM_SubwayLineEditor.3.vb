@@ -140,7 +140,6 @@ Partial Public Class FRM_SubwayLineEditor
         Dim N As New AlignmentNode
         obj.Points.Add(N)
         Dim i As Integer = obj.Points.Count - 1
-        DGV_XYZ.Rows.Add()
         UpdateXYZRow(N, i, DGV_XYZ)
     End Sub
     Private Sub DGV_XYZ_UserDeletingRow(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DGV_XYZ.UserDeletingRow
@@ -216,7 +215,6 @@ Partial Public Class FRM_SubwayLineEditor
 
         obj.Stations.Add(N)
         Dim i As Integer = obj.Stations.Count - 1
-        DGV_STATIONS.Rows.Add()
         UpdateStationRow(DGV_STATIONS, i, N)
     End Sub
 
@@ -255,7 +253,7 @@ Partial Public Class FRM_SubwayLineEditor
                     obj.Stations(r).EL_BASE = v
             End Select
         Catch ex As Exception
-
+            e.Cancel = True
         End Try
     End Sub
     Private Sub DGV_STATIONS_USER_DELETING_ROW(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DGV_STATIONS.UserDeletingRow
