@@ -1,3 +1,4 @@
+Imports System.Globalization
 Imports DEEPEX2014.MOD_SubwayOperationalCost
 
 Namespace DEEPEX2014
@@ -126,7 +127,7 @@ Public Class FRM_SubwayOperationalProfile
                     Dim ct As DateTime = Nothing
                     ' An unparsable time leaves the stored value unchanged without cancelling the
                     ' edit. Only an exception cancels.
-                    If DateTime.TryParse(cs, ct) Then
+                    If DateTime.TryParse(cs, CultureInfo.InvariantCulture, DateTimeStyles.None, ct) Then
                         OP.Levels(di).TimeLevels(ri).TimeStart = ct
                     End If
                 Catch ex As Exception
@@ -136,7 +137,7 @@ Public Class FRM_SubwayOperationalProfile
                 Try
                     Dim cs As String = "12/30/1899 " & e.FormattedValue.ToString
                     Dim ct As DateTime = Nothing
-                    If DateTime.TryParse(cs, ct) Then
+                    If DateTime.TryParse(cs, CultureInfo.InvariantCulture, DateTimeStyles.None, ct) Then
                         ' If the end is before the start, an exact "00:00:00" means midnight at
                         ' the end of the day; any other end becomes start plus one hour. For
                         ' example, with a 22:00 start, 00:00:00 gives 24:00 and 06:00 gives 23:00.
@@ -166,7 +167,7 @@ Public Class FRM_SubwayOperationalProfile
                 Try
                     Dim cs As String = e.FormattedValue.ToString
                     ' "1" and "0" are the TrueValue and FalseValue set on the check column.
-                    If cs = "1" Then
+                    If cs = "1" OrElse cs = Boolean.TrueString Then
                         OP.Levels(di).TimeLevels(ri).IsInactive = True
                     Else
                         OP.Levels(di).TimeLevels(ri).IsInactive = False
@@ -208,6 +209,7 @@ Public Class FRM_SubwayOperationalProfile
             OP.Levels.RemoveAt(i)
             ' Remove at the same index from both lists so LST keeps matching OP.Levels.
             LST.Items.RemoveAt(i)
+            If LST.Items.Count > 0 Then LST.SelectedIndex = Math.Min(i, LST.Items.Count - 1)
         End If
         If LST.Items.Count = 0 Then
             LST.Enabled = False
@@ -220,12 +222,19 @@ Public Class FRM_SubwayOperationalProfile
         Dim i As Integer = LST.SelectedIndex
         If i < 0 Then Exit Sub
         OP.Levels(i).Name = sender.Text
+        LST.Items(i) = OP.Levels(i).Name
+    End Sub
+
+    Dim DeletingRowIndex As Integer = -1
+
+    Private Sub DGV_UserDeletingRow(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DGV.UserDeletingRow
+        DeletingRowIndex = e.Row.Index
     End Sub
 
     Private Sub DGV_DeletedRow(sender As Object, e As DataGridViewRowEventArgs) Handles DGV.UserDeletedRow
         If IsUpdating Then Exit Sub
         Dim id As Integer = LST.SelectedIndex
-        Dim it As Integer = e.Row.Index
+        Dim it As Integer = DeletingRowIndex
         ' Grid rows must stay in TimeLevels order; the columns are not sortable to keep them
         ' aligned.
         OP.Levels(id).TimeLevels.RemoveAt(it)
@@ -235,7 +244,7 @@ Public Class FRM_SubwayOperationalProfile
         If IsUpdating Then Exit Sub
 
         Dim id As Integer = LST.SelectedIndex
-        Dim it As Integer = e.Row.Index
+        Dim it As Integer = e.Row.Index - 1
         ' The first row covers the whole day at a 5 minute frequency. Later rows copy the last one
         ' and run one hour from its end, so 06:00-09:00 is followed by 09:00-10:00.
         Dim iL As Integer = OP.Levels(id).TimeLevels.Count - 1
@@ -246,7 +255,7 @@ Public Class FRM_SubwayOperationalProfile
             li.TrainFrequencyMin = 5.0
         Else
             li = OP.Levels(id).TimeLevels.Item(iL).Clone
-            li.TimeStart = li.TimeEnd
+            li.TimeStart = DateTime.FromOADate(0).Add(li.TimeEnd.TimeOfDay)
             li.TimeEnd = li.TimeStart.AddHours(1.0)
         End If
         OP.Levels(id).TimeLevels.Add(li)
