@@ -20,6 +20,7 @@ Public Class FRM_SubwayOptimizationGeneratedLines
             Sub_Al_DGV.Item(2, i).Value = Math.Abs(costs(i))
             Sub_Al_DGV.Item(3, i).Value = smoothed(i).ToString
             Sub_Al_DGV.Item(4, i).Value = True
+            Sub_Al_DGV.Rows(i).Tag = i
         Next i
 
         Me.ShowDialog()
@@ -30,9 +31,9 @@ Public Class FRM_SubwayOptimizationGeneratedLines
         '' Button Okay clicked
         For i = 0 To FRM_checked.Count - 1
             If Sub_Al_DGV.Item(4, i).Value = True Then
-                FRM_checked(i) = True
+                FRM_checked(CInt(Sub_Al_DGV.Rows(i).Tag)) = True
             Else
-                FRM_checked(i) = False
+                FRM_checked(CInt(Sub_Al_DGV.Rows(i).Tag)) = False
             End If
         Next
 
