@@ -387,6 +387,7 @@ Partial Public Class FRM_SummaryPage
         Catch ex As Exception
             '.. do nothing.
         End Try
+        drx.Dispose()
     End Sub
 
 
