@@ -93,7 +93,7 @@ Partial Public Class FRM_SummaryPage
             DGV_TUNNEL_ALL_DS.RowHeadersWidthSizeMode = DataGridViewRowHeadersWidthSizeMode.AutoSizeToAllHeaders
             DGV_TUNNEL_ALL_DS.ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
@@ -143,10 +143,10 @@ Partial Public Class FRM_SummaryPage
             MOD_DesignSections.GenerateGridFromString(DGV_TUNNEL_DS, tempstring, True, False)
 
 
-            DGV_TUNNEL_ALL_DS.RowHeadersWidthSizeMode = DataGridViewRowHeadersWidthSizeMode.AutoSizeToAllHeaders
-            DGV_TUNNEL_ALL_DS.ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.AutoSize
+            DGV_TUNNEL_DS.RowHeadersWidthSizeMode = DataGridViewRowHeadersWidthSizeMode.AutoSizeToAllHeaders
+            DGV_TUNNEL_DS.ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
