@@ -52,18 +52,18 @@ Public Class FRM_SupportSpacing_Opt
 
     Private Sub GetFRM(ByRef o As MOD_ModelOptimizer.SupportOptimizeVariation)
         o.HorSpacingType = Me.CBX_TIEBACK_TYPE.SelectedIndex
-        o.HOR_SpacingMax = Me.TXT_TB_SPACE_MAX.Text
-        o.HOR_SpacingMin = Me.TXT_TB_SPACE_MIN.Text
-        o.HOR_SpacingInterval = Me.TXT_TB_STEP.Text
+        If IsNumeric(Me.TXT_TB_SPACE_MAX.Text) Then o.HOR_SpacingMax = Me.TXT_TB_SPACE_MAX.Text
+        If IsNumeric(Me.TXT_TB_SPACE_MIN.Text) Then o.HOR_SpacingMin = Me.TXT_TB_SPACE_MIN.Text
+        If IsNumeric(Me.TXT_TB_STEP.Text) Then o.HOR_SpacingInterval = Me.TXT_TB_STEP.Text
 
-        o.HOR_SpacingMaxStruts = Me.TXT_SP_SPACE_MAX.Text
-        o.HOR_SpacingMinStruts = Me.TXT_SP_SPACE_MIN.Text
-        o.HOR_SpacingIntervalStruts = Me.TXT_SP_STEP.Text
+        If IsNumeric(Me.TXT_SP_SPACE_MAX.Text) Then o.HOR_SpacingMaxStruts = Me.TXT_SP_SPACE_MAX.Text
+        If IsNumeric(Me.TXT_SP_SPACE_MIN.Text) Then o.HOR_SpacingMinStruts = Me.TXT_SP_SPACE_MIN.Text
+        If IsNumeric(Me.TXT_SP_STEP.Text) Then o.HOR_SpacingIntervalStruts = Me.TXT_SP_STEP.Text
 
         o.TiebackAngleType = Me.CBX_TB_ANGLE.SelectedIndex
-        o.TB_ANGLE_MAX = Me.TXT_TB_ANGLE_MAX.Text
-        o.TB_ANGLE_MIN = Me.TXT_TB_ANGLE_MIN.Text
-        o.TB_ANGLE_STEP = Me.TXT_TB_ANGLE_STEP.Text
+        If IsNumeric(Me.TXT_TB_ANGLE_MAX.Text) Then o.TB_ANGLE_MAX = Me.TXT_TB_ANGLE_MAX.Text
+        If IsNumeric(Me.TXT_TB_ANGLE_MIN.Text) Then o.TB_ANGLE_MIN = Me.TXT_TB_ANGLE_MIN.Text
+        If IsNumeric(Me.TXT_TB_ANGLE_STEP.Text) Then o.TB_ANGLE_STEP = Me.TXT_TB_ANGLE_STEP.Text
 
 
     End Sub
