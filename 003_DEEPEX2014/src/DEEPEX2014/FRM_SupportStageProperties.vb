@@ -34,7 +34,7 @@ Public Class FRM_SupportStageProperties
     Private Sub GetFRM(ByRef o As SupportStageProperties)
 
         o.IsPrestressed = CHK_AdjustPrestress.Checked
-        ' CDbl throws on blank or non-numeric text, leaving o partly updated.
+        ' CDbl throws on blank or non-numeric text; BTNOk_Click checks every box before OK is accepted.
         o.Prestress = CDbl(TXT_Prestress.Text)
 
         o.PaccidentH = CDbl(TXT_PhAcc.Text)
@@ -45,6 +45,10 @@ Public Class FRM_SupportStageProperties
     End Sub
 
     Private Sub BTNOk_Click(sender As Object, e As EventArgs) Handles BTNOk.Click
+        If Not (IsNumeric(TXT_Prestress.Text) AndAlso IsNumeric(TXT_PhAcc.Text) AndAlso IsNumeric(TXT_PyAcc.Text) AndAlso IsNumeric(TXT_Temperature.Text)) Then
+            MsgBox("Please enter a numeric value in every box.", MsgBoxStyle.Exclamation)
+            Exit Sub
+        End If
         GetVals = True
         Me.Hide()
     End Sub
