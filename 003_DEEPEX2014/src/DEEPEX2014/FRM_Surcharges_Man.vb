@@ -393,6 +393,12 @@ Public Class FRM_Surcharges_Man
             End Select
 
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, MyProgName)
+            Me.BeginInvoke(New MethodInvoker(Sub()
+                                                 RemoveHandler DGR.CellValidated, AddressOf DGR_CellValidated
+                                                 UpdateDGR(Project3D.DesignSections(nSectionCur).Surcharges, DGR, n)
+                                                 AddHandler DGR.CellValidated, AddressOf DGR_CellValidated
+                                             End Sub))
         End Try
 
     End Sub
@@ -403,7 +409,7 @@ Public Class FRM_Surcharges_Man
         Dim rmax As Integer
 
         Try
-            i = DGR.CurrentCell.RowIndex
+            i = e.Row.Index
             rmax = DGR.Rows.Count - 1
             Erase_Surcharge(i, Project3D.DesignSections(nSectionCur).Surcharges)
         Catch ex As Exception
@@ -581,9 +587,9 @@ Public Class FRM_Surcharges_Man
         Dim n As Integer = LST_ST.SelectedIndex
         Dim r As Integer
 
-        If n < 0 Then Exit Sub
+        If n < 0 OrElse DGR.CurrentCell Is Nothing Then Exit Sub
         r = DGR.CurrentCell.RowIndex
-        If r < 0 Then Exit Sub
+        If r < 0 OrElse r >= Project3D.DesignSections(nSectionCur).Surcharges.Count Then Exit Sub
         Dim ns As Integer = 7
         Dim qx1 As Double = DGR.Item(ns, r).Value
         Dim qz1 As Double = DGR.Item(ns + 1, r).Value
