@@ -229,11 +229,11 @@ Public Class FRM_TBMprofiles
         Try
             Dim i As Integer = Me.LST.SelectedIndex
             ' sender.Text is converted to the property's type at run time. Text that does not
-            ' convert throws and the exception is swallowed, so the profile keeps its old value
-            ' while the box still shows the typed text.
+            ' convert throws, the profile keeps its old value and the box is marked with the error.
             val(i).TotalLength = sender.Text
             Exit Sub
         Catch ex As Exception
+            ErrorProvider1.SetError(CType(sender, Control), ex.Message)
         End Try
     End Sub
 
@@ -244,6 +244,7 @@ Public Class FRM_TBMprofiles
             val(i).mFriction = sender.Text
             Exit Sub
         Catch ex As Exception
+            ErrorProvider1.SetError(CType(sender, Control), ex.Message)
         End Try
     End Sub
 
@@ -254,6 +255,7 @@ Public Class FRM_TBMprofiles
             val(i).TBMdiameter = sender.Text
             Exit Sub
         Catch ex As Exception
+            ErrorProvider1.SetError(CType(sender, Control), ex.Message)
         End Try
     End Sub
 
@@ -265,6 +267,7 @@ Public Class FRM_TBMprofiles
             val(i).ShieldLength = sender.Text
             Exit Sub
         Catch ex As Exception
+            ErrorProvider1.SetError(CType(sender, Control), ex.Message)
         End Try
     End Sub
 
@@ -275,6 +278,7 @@ Public Class FRM_TBMprofiles
             val(i).RamShoeThickness = sender.Text
             Exit Sub
         Catch ex As Exception
+            ErrorProvider1.SetError(CType(sender, Control), ex.Message)
         End Try
     End Sub
 
@@ -285,6 +289,7 @@ Public Class FRM_TBMprofiles
             val(i).RamShoeOutsideWidth = sender.Text
             Exit Sub
         Catch ex As Exception
+            ErrorProvider1.SetError(CType(sender, Control), ex.Message)
         End Try
     End Sub
 
@@ -295,6 +300,7 @@ Public Class FRM_TBMprofiles
             val(i).RamShoeInnerWidth = sender.Text
             Exit Sub
         Catch ex As Exception
+            ErrorProvider1.SetError(CType(sender, Control), ex.Message)
         End Try
     End Sub
 
@@ -305,6 +311,7 @@ Public Class FRM_TBMprofiles
             val(i).PadArea = sender.Text
             Exit Sub
         Catch ex As Exception
+            ErrorProvider1.SetError(CType(sender, Control), ex.Message)
         End Try
     End Sub
 
@@ -315,6 +322,7 @@ Public Class FRM_TBMprofiles
             val(i).NominalTorque = sender.Text
             Exit Sub
         Catch ex As Exception
+            ErrorProvider1.SetError(CType(sender, Control), ex.Message)
         End Try
     End Sub
 
@@ -325,6 +333,7 @@ Public Class FRM_TBMprofiles
             val(i).MaxPadThrust = sender.Text
             Exit Sub
         Catch ex As Exception
+            ErrorProvider1.SetError(CType(sender, Control), ex.Message)
         End Try
     End Sub
 
@@ -345,6 +354,7 @@ Public Class FRM_TBMprofiles
             val(i).ForcePerPadShoe = sender.Text
             Exit Sub
         Catch ex As Exception
+            ErrorProvider1.SetError(CType(sender, Control), ex.Message)
         End Try
     End Sub
 
@@ -355,6 +365,7 @@ Public Class FRM_TBMprofiles
             val(i).ExcavationDiameter = sender.Text
             Exit Sub
         Catch ex As Exception
+            ErrorProvider1.SetError(CType(sender, Control), ex.Message)
         End Try
     End Sub
 
@@ -365,6 +376,7 @@ Public Class FRM_TBMprofiles
             val(i).EPBpressure = sender.Text
             Exit Sub
         Catch ex As Exception
+            ErrorProvider1.SetError(CType(sender, Control), ex.Message)
         End Try
     End Sub
 
@@ -375,6 +387,7 @@ Public Class FRM_TBMprofiles
             val(i).EffectiveRamShoeWidth = sender.Text
             Exit Sub
         Catch ex As Exception
+            ErrorProvider1.SetError(CType(sender, Control), ex.Message)
         End Try
     End Sub
 
@@ -385,6 +398,7 @@ Public Class FRM_TBMprofiles
             val(i).EffectiveRamShoeHeight = sender.Text
             Exit Sub
         Catch ex As Exception
+            ErrorProvider1.SetError(CType(sender, Control), ex.Message)
         End Try
     End Sub
 
@@ -395,6 +409,7 @@ Public Class FRM_TBMprofiles
             val(i).EccentricitySegmentToRamShoe = sender.Text
             Exit Sub
         Catch ex As Exception
+            ErrorProvider1.SetError(CType(sender, Control), ex.Message)
         End Try
     End Sub
 
@@ -405,6 +420,7 @@ Public Class FRM_TBMprofiles
             val(i).EccentricitySegmentToBearingArea = sender.Text
             Exit Sub
         Catch ex As Exception
+            ErrorProvider1.SetError(CType(sender, Control), ex.Message)
         End Try
     End Sub
 
@@ -415,6 +431,7 @@ Public Class FRM_TBMprofiles
             val(i).EccentricityMaxSegmentAndRamShoeContactArea = sender.Text
             Exit Sub
         Catch ex As Exception
+            ErrorProvider1.SetError(CType(sender, Control), ex.Message)
         End Try
     End Sub
 
@@ -425,6 +442,7 @@ Public Class FRM_TBMprofiles
             val(i).BreaktrhoughTorque = sender.Text
             Exit Sub
         Catch ex As Exception
+            ErrorProvider1.SetError(CType(sender, Control), ex.Message)
         End Try
     End Sub
 
@@ -435,6 +453,7 @@ Public Class FRM_TBMprofiles
             val(i).AppliedPressureUnderPadArea = sender.Text
             Exit Sub
         Catch ex As Exception
+            ErrorProvider1.SetError(CType(sender, Control), ex.Message)
         End Try
     End Sub
 
