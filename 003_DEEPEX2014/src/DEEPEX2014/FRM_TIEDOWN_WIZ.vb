@@ -43,7 +43,7 @@ Public Class FRM_TIEDOWN_WIZ
                 PAN_PILEMETHODS.Visible = False
                 PAN_L.Visible = False
         End Select
-        CBX_SEC.SelectedIndex = 0
+        If CBX_SEC.Items.Count > 0 Then CBX_SEC.SelectedIndex = 0
         CBX_SLAB_START.Items.Add("Not selected")
         CBX_SLAB_BOTTOM.Items.Add("Not selected")
         For Each Sl In Project3D.Slabs3D
@@ -68,6 +68,8 @@ Public Class FRM_TIEDOWN_WIZ
             ' slab, and nothing is added.
             Dim SlSt As Integer = CBX_SLAB_START.SelectedIndex - 1
             If SlSt < 0 Then Exit Sub
+            ' An empty section list leaves no section to give the new supports.
+            If CBX_SEC.SelectedIndex < 0 Then Exit Sub
             ' The text is converted to Double implicitly, so non-numeric input throws here.
             Dim xs As Double = TXT_xSTART.Text
             Dim ys As Double = TXT_ySTART.Text
