@@ -240,10 +240,6 @@ L0:
 
         Dim i1, i2, iST As Integer
         Dim wallBTmelev As Double
-        ' These lookups run before iDS and iW are clamped below. A negative selection therefore
-        ' jumps to L0 before the boxes are reset to N/C, so the old values stay.
-        i1 = MOD_Walls.Find_iAtEL(Project3D.DesignSections(iDS).Staging(iW).Wres, L1)
-        i2 = MOD_Walls.Find_iAtEL(Project3D.DesignSections(iDS).Staging(iW).Wres, L2)
 
         iDS = CBX_DS.SelectedIndex
         If iDS < 0 Then
@@ -254,6 +250,8 @@ L0:
         If iW < 0 Then
             iW = 0
         End If
+        i1 = MOD_Walls.Find_iAtEL(Project3D.DesignSections(iDS).Staging(iW).Wres, L1)
+        i2 = MOD_Walls.Find_iAtEL(Project3D.DesignSections(iDS).Staging(iW).Wres, L2)
 
         ' The stage index is not clamped here, so no selection makes the DR_Side lookup fail and
         ' jumps to L0.
