@@ -126,7 +126,7 @@ Partial Public Class FRM_TableResults
                     header = " "
                 End Try
 
-                kW = "COL_" & cn
+                kW = "COL_" & d
                 DGRenvelope.Columns.Add(kW, header)
 
                 DGRenvelope.Columns(d).ReadOnly = True
