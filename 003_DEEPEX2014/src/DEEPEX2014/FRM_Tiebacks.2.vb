@@ -126,7 +126,7 @@ Partial Public Class FRM_Tiebacks
         Try
             MyTB1(nLSelected).Fy = Project3D.RebarSteel(MyTB1(nLSelected).RebarMatIndex).Ft(0)
             MyTB1(nLSelected).Fmax = Math.Round(TiebackFmax(MyTB1(nLSelected), Project3D.GeneralInfo, SteelCodes(Project3D.DesignSections(nDesignSection).MySupportSteelCodeULT).Rtb), 2)
-            MyTB1(nLSelected).Fall = Math.Round(TiebackFmax(MyTB1(nLSelected), Project3D.GeneralInfo, SteelCodes(Project3D.DesignSections(nDesignSection).MySupportSteelCodeALL).Rtb), 2)
+            MyTB1(nLSelected).Fall = Math.Round(TiebackFmax(MyTB1(nLSelected), Project3D.GeneralInfo, MyTB1(nLSelected).AllSTR), 2)
             TXT_Fmax.Text = MyTB1(nLSelected).Fmax
             TXT_Fall.Text = MyTB1(nLSelected).Fall
         Catch ex As System.Exception
@@ -170,7 +170,7 @@ Partial Public Class FRM_Tiebacks
             If X > 1 Then Throw New System.Exception("Factor must be less than 1")
             If X > VR Then
                 MyMessage = "Typical allowable stress factors for SERVICE designs are smaller than " & VR & Chr(13) & Chr(10)
-                MyMessage = "Typical ultimate stress factors for LRFD designs can be as high as 0.91" & Chr(13) & Chr(10)
+                MyMessage = MyMessage & "Typical ultimate stress factors for LRFD designs can be as high as 0.91" & Chr(13) & Chr(10)
                 MyMessage = MyMessage & "Do you want to use " & VR & "?"
                 Dim MyCaption As String = MyProgName & ":  " & "WARNING HIGH ALLOWABLE STRESS FACTOR"
 
@@ -290,7 +290,7 @@ Partial Public Class FRM_Tiebacks
         ErrorProvider1.SetError(sender, "")
         Dim MyData As String = sender.text
         Dim nLSelected As Integer = LST_Tiebacks.SelectedIndex
-        MyTB1(nLSelected).FallGEO = sender.Text
+        MyTB1(nLSelected).Fall = sender.Text
         Try
             ' Fmax is raised to match Fall whenever Fall exceeds it, so Fall never stays above
             ' Fmax.
