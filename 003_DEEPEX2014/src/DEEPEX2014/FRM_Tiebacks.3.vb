@@ -188,7 +188,7 @@ Partial Public Class FRM_Tiebacks
             ' The advisory checks compare the typed value. Answering Yes replaces the text with
             ' the limit, which is not validated again. Answering No keeps the typed value, and
             ' validation still passes.
-            If BigValue > MaxReasonable Then
+            If BigValue > MaxReasonable AndAlso MaxReasonable >= SmallValue Then
                 xMessage = "Typically tiebacks are shorter than " & MaxReasonable & " " & Xunit & vbCrLf
                 xMessage = xMessage & "Do you want to use " & MaxReasonable & " " & Xunit & "?"
                 Ravel = MsgBox(xMessage, MsgBoxStyle.YesNo, MyProgName & ": Non typical value")
@@ -261,7 +261,7 @@ Partial Public Class FRM_Tiebacks
                     sender.text = MaxReasonable
                 End If
             End If
-            If BigValue < MinReasonable Then
+            If BigValue < MinReasonable AndAlso MinReasonable <= SmallValue Then
                 xMessage = "Typically tiebacks are longer than " & MinReasonable & " " & Xunit & vbCrLf
                 xMessage = xMessage & "Do you want to use " & MinReasonable & " " & Xunit & "?"
                 Ravel = MsgBox(xMessage, MsgBoxStyle.YesNo, MyProgName & ": Non typical value")
