@@ -134,7 +134,8 @@ Public Class FRM_TimberSection
             'check with selected list
             For I = 0 To LST_Struts.Items.Count - 1
                 'check names
-                If StrComp(StrName, StrName2, CompareMethod.Text) = 0 Then
+                StrName2 = LST_Struts.Items.Item(I)
+                If StrComp(StrName, StrName2, CompareMethod.Text) = 0 And I <> iAct Then
                     Throw New Exception("This section name already exists. Enter another name.")
                 End If
             Next I
