@@ -56,7 +56,7 @@ Public Class FRM_TimeLineEvents
                                                        ByRef P3 As MOD_3D_Project.Project3D_Deep)
         ' ObjectType indexes COL_ItemType.Items, so it must be 0 to 7. 0 is a wall perimeter, 3 a
         ' strut, 4 an anchor and 6 a wall item. Types 1, 2 and 5 get no name lookup.
-        D.Item(0, i).Value = COL_ItemType.Items(o.ObjectType)
+        If o.ObjectType >= 0 Then D.Item(0, i).Value = COL_ItemType.Items(o.ObjectType)
         Select Case o.ObjectType
             Case 0
                 Dim W As MOD_WallPerimeters.WallPerimeter = P3.ReturnWallPerimeterByTag(o.ObjectReference)
@@ -90,11 +90,11 @@ Public Class FRM_TimeLineEvents
         LTAGS.Add(o.ObjectReference)
         ' ONAME records the name as first shown, so validation can tell whether the user changed
         ' it.
-        ONAME.Add(D.Item(1, i).Value.ToString)
+        ONAME.Add(If(D.Item(1, i).Value, "").ToString)
 
         D.Item(2, i).Value = o.TimeStamp.ToString
         ' EventType indexes COL_State.Items, so it must be 0 to 5.
-        D.Item(3, i).Value = COL_State.Items(o.EventType)
+        If o.EventType >= 0 Then D.Item(3, i).Value = COL_State.Items(o.EventType)
         D.Item(4, i).Value = o.State.IsEnabled
         D.Item(5, i).Value = o.State.IsActive
         D.Item(6, i).Value = o.Description
@@ -105,7 +105,7 @@ Public Class FRM_TimeLineEvents
         LTAGS.Add(" ")
         ONAME.Add(" ")
     End Sub
-    Private Sub dgv_Deletedrow(sender As Object, e As DataGridViewRowEventArgs) Handles DGV.UserDeletedRow
+    Private Sub dgv_Deletingrow(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DGV.UserDeletingRow
         Dim i As Integer = e.Row.Index
         LTAGS.RemoveAt(i)
         ONAME.RemoveAt(i)
@@ -116,6 +116,7 @@ Public Class FRM_TimeLineEvents
                        ByRef P3 As MOD_3D_Project.Project3D_Deep)
         ' The target list is rebuilt from scratch, so rows deleted in the grid drop out of the
         ' result.
+        If L Is Nothing Then L = New List(Of DeepEx2.TimeEvents.ConstructionTimeEvent)
         L.Clear()
         For i As Integer = 0 To D.Rows.Count - 1
             ' The blank new-row placeholder at the bottom is not an event.
@@ -152,6 +153,7 @@ Public Class FRM_TimeLineEvents
         Select Case e.ColumnIndex
             Case 1
                 Dim ot As Integer = COL_ItemType.Items.IndexOf(DGV.Item(0, i).Value)
+                If DGV.Rows(i).IsNewRow Then Exit Sub
                 Dim NM As String = e.FormattedValue.ToString
                 ' An unchanged name needs no lookup. This also lets a cell through that already
                 ' holds a resolved name.
@@ -212,6 +214,7 @@ Public Class FRM_TimeLineEvents
         Select Case col
             Case 1
                 Dim i As Integer = e.RowIndex
+                If i < 0 Then Exit Sub
                 Dim ot As Integer = COL_ItemType.Items.IndexOf(DGV.Item(0, i).Value)
                 Dim NML As New List(Of String)
                 Dim TGL As New List(Of String)
@@ -251,7 +254,7 @@ Public Class FRM_TimeLineEvents
                     Dim IND As Integer = -1
                     Dim fs As New FRM_SelectFromList(NML, IND, "")
                     IND = fs.VAL
-                    If IND > 0 Then
+                    If IND >= 0 Then
                         Dim D As String = NML(IND)
                         Dim T As String = TGL(IND)
                         LTAGS(i) = T
@@ -283,14 +286,30 @@ Public Class FRM_TimeLineEvents
 
     Private Sub BTN_StartDate_Click(sender As Object, e As EventArgs) Handles BTN_StartDate.Click
         Dim D As New DateTimePicker
-        D.Show()
+        ShowPicker(D)
         TXT_StartDate.Text = D.Value.ToString
     End Sub
 
     Private Sub BTN_EndtDate_Click(sender As Object, e As EventArgs) Handles BTN_EndDate.Click
         Dim D As New DateTimePicker
-        D.Show()
+        ShowPicker(D)
         TXT_EndDate.Text = D.Value.ToString
+    End Sub
+
+    Private Sub ShowPicker(ByVal D As DateTimePicker)
+        Using F As New Form
+            Dim B As New Button
+            B.Text = "OK"
+            B.Dock = DockStyle.Bottom
+            B.DialogResult = DialogResult.OK
+            D.Dock = DockStyle.Top
+            F.Controls.Add(D)
+            F.Controls.Add(B)
+            F.AcceptButton = B
+            F.StartPosition = FormStartPosition.CenterParent
+            F.ShowDialog(Me)
+            F.Controls.Remove(D)
+        End Using
     End Sub
 
     Private Sub BTN_GENERATE_Click(sender As Object, e As EventArgs) Handles BTN_GENERATE.Click
