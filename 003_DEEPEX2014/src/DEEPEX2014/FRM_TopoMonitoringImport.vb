@@ -76,6 +76,8 @@ Public Class FRM_TopoMonitoringImport
                 RawCoords = oImport
                 DGV.DataSource = RawCoords
                 DGV.SelectAll()
+            Else
+                Exit Sub
             End If
 
             ' The file's creation time only fills the date box. Rows get it only when Set selected
@@ -198,8 +200,19 @@ Public Class FRM_TopoMonitoringImport
 
     Private Sub Button_StartDate_Click(sender As Object, e As EventArgs) Handles Button_StartDate.Click
         Dim dtp As New DateTimePicker
-        dtp.Show()
-        TXT_DateToImport.Text = dtp.Value.ToString
+        Using f As New Form
+            Dim ok As New Button With {.Text = "OK", .DialogResult = DialogResult.OK, .Dock = DockStyle.Bottom}
+            dtp.Dock = DockStyle.Top
+            f.Controls.Add(dtp)
+            f.Controls.Add(ok)
+            f.AcceptButton = ok
+            f.FormBorderStyle = FormBorderStyle.FixedDialog
+            f.StartPosition = FormStartPosition.CenterParent
+            f.ClientSize = New Size(250, dtp.Height + ok.Height)
+            If f.ShowDialog(Me) = DialogResult.OK Then
+                TXT_DateToImport.Text = dtp.Value.ToString
+            End If
+        End Using
     End Sub
 
     Private Sub Button_NamesToSet_Click(sender As Object, e As EventArgs) Handles Button_NamesToSet.Click
@@ -373,7 +386,7 @@ Public Class FRM_TopoMonitoringImport
 
     Private Sub Button_Delete_Click(sender As Object, e As EventArgs) Handles Button_Delete.Click
         If MessageBox.Show("This will delete your currently selected group. Are you sure?", "Warning", MessageBoxButtons.OKCancel, MessageBoxIcon.Warning) = DialogResult.OK Then
-            TempGroups.RemoveAt(selectedGroupIndex)
+            If selectedGroupIndex >= 0 Then TempGroups.RemoveAt(selectedGroupIndex)
         End If
         ' The selection is cleared whether or not the user confirmed the delete.
         UpdateGroups()
@@ -416,36 +429,36 @@ Public Class FRM_TopoMonitoringImport
 
     ''' <summary>
     ''' Each reference box writes back to the selected group only when focus leaves it. The text is
-    ''' converted implicitly on assignment.
+    ''' converted implicitly on assignment when it is numeric, and ignored otherwise.
     ''' </summary>
     Private Sub TXT_xRef_Validated(sender As Object, e As EventArgs) Handles TXT_Xref.Validated
         If selectedGroup Is Nothing Then Exit Sub
-        selectedGroup.GeoRef.Position.x = TXT_Xref.Text
+        If IsNumeric(TXT_Xref.Text) Then selectedGroup.GeoRef.Position.x = TXT_Xref.Text
     End Sub
 
     Private Sub TXT_yRef_Validated(sender As Object, e As EventArgs) Handles TXT_Yref.Validated
         If selectedGroup Is Nothing Then Exit Sub
-        selectedGroup.GeoRef.Position.y = TXT_Yref.Text
+        If IsNumeric(TXT_Yref.Text) Then selectedGroup.GeoRef.Position.y = TXT_Yref.Text
     End Sub
 
     Private Sub TXT_zRef_Validated(sender As Object, e As EventArgs) Handles TXT_Zref.Validated
         If selectedGroup Is Nothing Then Exit Sub
-        selectedGroup.GeoRef.Position.z = TXT_Zref.Text
+        If IsNumeric(TXT_Zref.Text) Then selectedGroup.GeoRef.Position.z = TXT_Zref.Text
     End Sub
 
     Private Sub TXT_Rotation_Validated(sender As Object, e As EventArgs) Handles TXT_Rotation.Validated
         If selectedGroup Is Nothing Then Exit Sub
-        selectedGroup.GeoRef.Rotation = TXT_Rotation.Text
+        If IsNumeric(TXT_Rotation.Text) Then selectedGroup.GeoRef.Rotation = TXT_Rotation.Text
     End Sub
 
     Private Sub TXT_xOrigin_Validated(sender As Object, e As EventArgs) Handles TXT_xOrigin.Validated
         If selectedGroup Is Nothing Then Exit Sub
-        selectedGroup.GeoRef.Origin.x = TXT_xOrigin.Text
+        If IsNumeric(TXT_xOrigin.Text) Then selectedGroup.GeoRef.Origin.x = TXT_xOrigin.Text
     End Sub
 
     Private Sub TXT_yOrigin_Validated(sender As Object, e As EventArgs) Handles TXT_yOrig.Validated
         If selectedGroup Is Nothing Then Exit Sub
-        selectedGroup.GeoRef.Origin.y = TXT_yOrig.Text
+        If IsNumeric(TXT_yOrig.Text) Then selectedGroup.GeoRef.Origin.y = TXT_yOrig.Text
     End Sub
 End Class
 End Namespace
