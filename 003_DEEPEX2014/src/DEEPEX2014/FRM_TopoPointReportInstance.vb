@@ -79,6 +79,7 @@ Public Class FRM_TopoPointReportInstance
 
 
         TXT_Name.Text = o.Name
+        CHK_IncludeInReport.Checked = o.IncludeInReport
 
 
         TXT_FigureName.Text = o.FigureNumber
@@ -251,6 +252,7 @@ Public Class FRM_TopoPointReportInstance
             MyL(h).ImagePathList.Add(fnmv)
 
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
 
         End Try
 
