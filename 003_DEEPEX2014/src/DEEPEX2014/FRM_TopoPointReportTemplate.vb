@@ -104,7 +104,7 @@ Public Class FRM_TopoPointReportTemplate
             '------------------------------
             'make sure we aren't redundantly copying file over itself.
             If sourcePath <> targetPath Then
-                My.Computer.FileSystem.CopyFile(sourcePath, targetPath)
+                My.Computer.FileSystem.CopyFile(sourcePath, targetPath, True)
             End If
 
             'regardless we want to put the new image in the list (it might be a renamed file)
