@@ -191,6 +191,7 @@ Public Class FRM_TopoReportInstances
         n = n - 1 'first list item is "Not selected"
         Dim t As Integer = CBX_Template2.SelectedIndex
         t = t - 1
+        If t < 0 Then Return
         If n < 0 Then Return 'sanity check
         Dim Lout As List(Of TopoPointReportInstance) =
             TopoPointReportGenerator.GenerateTopoInstancesAutoFromGroup(MyS.TopoMonitoringGroups(n), MyS.TopoReportTemplates(t), 4)
@@ -253,8 +254,10 @@ Public Class FRM_TopoReportInstances
         Dim CBX_ind As Integer = CBX_MonitoringGroup.SelectedIndex - 1
         If CBX_ind < 0 Then
             'The monitoring group is reset
+            LL(LSTind).MonitoringGroupTag = ""
             CHK_ALL_PTS.Items.Clear()
         Else
+            LL(LSTind).MonitoringGroupTag = MyS.TopoMonitoringGroups(CBX_ind).Tag
             UpdateChklist(LL(LSTind), CHK_ALL_PTS)
         End If
 
