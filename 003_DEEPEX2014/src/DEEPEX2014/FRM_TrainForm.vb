@@ -146,7 +146,7 @@ Public Class FRM_TrainForm
         ' User-added rows are off, so the last row is the one just added. Its index matches
         ' T.Trains only while both hold the same number of tracks.
         Dim N As Integer = DGV.Rows.Count - 1
-        UpdateTrainTrackRow(DGV, T.Trains(N), N)
+        UpdateTrainTrackRow(DGV, T2, N)
     End Sub
 
     Private Sub BTN_SET_E80_Click(sender As Object, e As EventArgs) Handles BTN_SET_E80.Click
