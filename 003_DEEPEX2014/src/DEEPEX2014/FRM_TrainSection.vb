@@ -42,7 +42,7 @@ Class FRM_TrainSection
         Else
             ' With no sections, no selection event fires, so the dimension group keeps its
             ' designer state, which is disabled.
-            Me.LST.Enabled = False
+            Me.GRB.Enabled = False
         End If
 
 
@@ -139,10 +139,19 @@ Class FRM_TrainSection
     Private Sub RBTN_New1_Click(sender As System.Object, e As System.EventArgs) Handles RBTN_New1.Click
         Dim Name As String = ""
         Dim TS As New TrainSection(True) 'Class is in MOD_...
-        Name = "TRAIN " & L.Count + 1
+        Dim n As Integer = L.Count + 1
+        Dim Taken As Boolean
+        Do
+            Name = "TRAIN " & n
+            Taken = False
+            For Each it In Me.LST.Items
+                If StrComp(CStr(it), Name, CompareMethod.Text) = 0 Then Taken = True
+            Next
+            n += 1
+        Loop While Taken
         TS.Name = Name
         ' Added to L before the listbox, because selecting the new item fills the form from L.
-        ' With two sections, the new one is named "TRAIN 3".
+        ' With two sections, the new one is named "TRAIN 3" unless that name is taken.
         L.Add(TS)
         Me.LST.Items.Add(TS.Name)
         Me.LST.SelectedIndex = Me.LST.Items.Count - 1
@@ -200,7 +209,8 @@ Class FRM_TrainSection
         Try
             'so we are modifying this one and it does not exist yet
             For k = 0 To LST.Items.Count - 1
-                If StrComp(name, s_old, CompareMethod.Text) = 0 Then Throw New Exception("This section name already exists. Enter another name.")
+                s_old = CStr(LST.Items(k))
+                If k <> i AndAlso StrComp(name, s_old, CompareMethod.Text) = 0 Then Throw New Exception("This section name already exists. Enter another name.")
             Next
 
 
