@@ -19,10 +19,27 @@ Public Class FRM_TransientWaterAnalysis
     End Sub
 
     Private Sub BTNOk_Click(sender As Object, e As EventArgs) Handles BTNOk.Click
+        If Not ValuesConvert() Then
+            MessageBox.Show("Please enter a valid number in every field.")
+            Return
+        End If
         GetVals = True
         ' Hiding ends ShowDialog but keeps the controls filled, which GetFRM still reads.
         Me.Hide()
     End Sub
+
+    Private Function ValuesConvert() As Boolean
+        Try
+            Dim D As Double = CDbl(TXT_Duration.Text) + CDbl(TXT_InitialTimeStep.Text) + CDbl(TXT_MaxTimeStep.Text) +
+                CDbl(TXT_MinTimeSTep.Text) + CDbl(TXT_Porosity.Text) + CDbl(TXT_SpecificStorage.Text)
+            Dim I As Integer = CInt(TXT_MaxIter.Text)
+            Return True
+        Catch ex As InvalidCastException
+            Return False
+        Catch ex As OverflowException
+            Return False
+        End Try
+    End Function
 
     Private Sub BTNCancel_Click(sender As Object, e As EventArgs) Handles BTNCancel.Click
         Me.Hide()
