@@ -47,6 +47,7 @@ Public Class FRM_TransportAvailabilityService
                 Case 0
                     DGV_TransportAvailabilityService.Item(0, count).Value = "Extruded Structure"
                 Case Else
+                    DGV_TransportAvailabilityService.Item(0, count).Tag = transportacail(count).OWNERTYPE
             End Select
 
             DGV_TransportAvailabilityService.Item(1, count).Value = transportacail(count).OWNERINDEX
@@ -76,6 +77,10 @@ Public Class FRM_TransportAvailabilityService
                 Select Case DGV_TransportAvailabilityService.Item(0, count).Value
                     Case "Extruded Structure"
                         transportacail(idx).OWNERTYPE = 0
+                    Case Else
+                        If DGV_TransportAvailabilityService.Item(0, count).Tag IsNot Nothing Then
+                            transportacail(idx).OWNERTYPE = DGV_TransportAvailabilityService.Item(0, count).Tag
+                        End If
 
                 End Select
 
