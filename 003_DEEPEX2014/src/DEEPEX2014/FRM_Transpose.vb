@@ -56,7 +56,11 @@ Public Class FRM_Transpose
         Me.ShowDialog()
         If Not GetVals Then Exit Sub
 
-        If S Is Nothing Then Exit Sub
+        If S Is Nothing Then
+            MySite.MyTranspose = Nothing
+            MySite.ExamineTransposeCorrectionIndexes(L1)
+            Exit Sub
+        End If
         NL = S.GetUpperBound(0)
         ReDim MySite.MyTranspose(NL)
         For K = 0 To NL
@@ -162,7 +166,7 @@ Public Class FRM_Transpose
         DGR.Item(2, K).Value = S(II).B(K)
     End Sub
 
-    Private Sub DGR_UserDeletedRow(sender As System.Object, e As System.Windows.Forms.DataGridViewRowEventArgs) Handles DGR.UserDeletedRow
+    Private Sub DGR_UserDeletingRow(sender As System.Object, e As System.Windows.Forms.DataGridViewRowCancelEventArgs) Handles DGR.UserDeletingRow
         On Error Resume Next
 
         Dim K As Integer
@@ -192,6 +196,7 @@ Public Class FRM_Transpose
         Update(S(K))
         LST.Enabled = True
         GRB_General.Enabled = True
+        BTN_Delete.Enabled = True
 
         ReDim Preserve L1(K)
         ' -1 marks a correction that has no original at the site.
@@ -228,6 +233,7 @@ Public Class FRM_Transpose
             BTN_Delete.Enabled = False
             Exit Sub
         End If
+        If K1 < 0 Then Exit Sub
 
         ' Drop the mapping entry first, so the remaining corrections keep their original indices.
         Mod_Math.Array_RemoveItem(L1, K1)
