@@ -57,9 +57,8 @@ Public Class FRM_TrenchResults
         Me.CVP_Trench_THETA.clearCurves()
         Try
             For n As Integer = 0 To S.GetUpperBound(0)
-                ' Only SLcombIsCalculated decides which cases are drawn; the list's ticks are not
-                ' read here.
-                If S(n).SLcombIsCalculated Then
+                ' Only calculated cases that are ticked in the list are drawn.
+                If S(n).SLcombIsCalculated AndAlso CLB_Trench.GetItemChecked(n) Then
                     Dim str = "FS3D_Case " & n
                     If CHK_Trench_Show3D.Checked Then
                         Dim GC As New correlationControl.GraphCurve(str, S(n).MyColor, S(n).FSpanel, S(n).EL)
