@@ -62,7 +62,7 @@ Public Class FRM_TrenchResultsUser
 
                 'For each combination that has been flagged as 'calculated' add the results
                 'to the correlationValuepicker
-                If (S(I).SLcombIsCalculated = True) Then
+                If (S(I).SLcombIsCalculated = True AndAlso CLB_Trench.GetItemChecked(I)) Then
 
                     Dim tmpGraphCurve As correlationControl.GraphCurve
                     Dim sTmp As String
