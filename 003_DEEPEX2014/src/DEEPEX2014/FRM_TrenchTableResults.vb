@@ -49,7 +49,7 @@ Public Class FRM_TrenchTableResults
             ' The table is indexed (column, row): rows 0 and 1 join into each header, and data
             ' starts at row 2.
             Dim NumRow As Integer = TemptablAnalysis.GetUpperBound(1)
-            Dim L(TemptablAnalysis.GetUpperBound(1)) As String
+            Dim L(TemptablAnalysis.GetUpperBound(0)) As String
             Dim i As Integer
             For i = 0 To TemptablAnalysis.GetUpperBound(0)
                 DGR.Columns.Add("COL" & i, TemptablAnalysis(i, 0) & " " & TemptablAnalysis(i, 1))
@@ -77,7 +77,7 @@ Public Class FRM_TrenchTableResults
             Next
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
 
@@ -118,13 +118,25 @@ Public Class FRM_TrenchTableResults
                     ' The full table is regenerated, not read from the grid, so it includes both
                     ' header rows.
                     SLcomb(I2).GenerateFSTHtable(SLcomb(I2), StringArray, True, Project3D.GeneralInfo)
-                    Clipboard.SetDataObject(StringArray, True)
+                    Clipboard.SetDataObject(ToTabText(StringArray), True)
             End Select
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub
+
+    Private Function ToTabText(ByVal A(,) As String) As String
+        Dim SB As New System.Text.StringBuilder
+        For R = 0 To A.GetUpperBound(1)
+            For C = 0 To A.GetUpperBound(0)
+                If C > 0 Then SB.Append(vbTab)
+                SB.Append(A(C, R))
+            Next
+            SB.AppendLine()
+        Next
+        Return SB.ToString
+    End Function
 End Class
 End Namespace
