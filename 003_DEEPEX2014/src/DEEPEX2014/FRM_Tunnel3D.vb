@@ -97,9 +97,13 @@ Public Class FRM_Tunnel3D
             u.IncludeInCostEstimation = Me.CHK_IncludeCost.Checked
 
             ' Only the first segment's SECTION_TAG is set from the combo here.
-            u.Items(0).SECTION_TAG = Project3D.TunnelSections(Me.CBX_SECTION.SelectedIndex).Tag
+            If u.Items.Count > 0 Then
+                u.Items(0).SECTION_TAG = Project3D.TunnelSections(Me.CBX_SECTION.SelectedIndex).Tag
+            End If
             u.FEM_MODEL_APPROACH = Me.CBX_FEM_METHOD.SelectedIndex
-            u.DLFEM = CDbl(TXT_DLFEM.Text)
+            Dim dl As Double
+            If Not Double.TryParse(TXT_DLFEM.Text, dl) Then dl = 0.0#
+            u.DLFEM = dl
 
             'check that it is not zero
             If u.DLFEM <= 0.0# Then
@@ -246,6 +250,9 @@ Public Class FRM_Tunnel3D
 
         ' The new point is inserted before the current row and takes its index. Later points shift
         ' down by one, so the whole grid is rebuilt.
+        If Me.DGV.CurrentRow Is Nothing Then
+            Exit Sub
+        End If
         Dim i As Integer = Me.DGV.CurrentRow.Index
         If i < 0 Then
             Exit Sub
@@ -311,6 +318,7 @@ Public Class FRM_Tunnel3D
         Select Case e.ColumnIndex
             Case 4
                 Dim iP As Integer = e.RowIndex
+                If iP < 0 Then Exit Sub
                 Dim d As New FRM_ItemStageProperties(u.Items(iTM).Items(iP).StageProperties, Me.nStages, Me.MyStageNumber, 0)
         End Select
 
@@ -380,7 +388,7 @@ Public Class FRM_Tunnel3D
             Dim performVolLoss As Boolean
 
             ' Non-numeric text makes these conversions throw; the catch below ends the
-            ' regeneration silently and leaves the grids unchanged.
+            ' regeneration, shows the error and refreshes the grids.
             intialStage = CInt(Me.TXT_START_STAGE.Text)
             dLFem = CDbl(Me.TXT_DLFEM.Text)
 
@@ -410,6 +418,11 @@ Public Class FRM_Tunnel3D
             UpdateDGV_TBseg(u.Items(Me.CBX_LINE.SelectedIndex), DGV_BOLTS)
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
+            If Me.CBX_LINE.SelectedIndex >= 0 Then
+                UpdateDGV_CalcItems(u.Items(Me.CBX_LINE.SelectedIndex), DGV_C)
+                UpdateDGV_TBseg(u.Items(Me.CBX_LINE.SelectedIndex), DGV_BOLTS)
+            End If
         End Try
 
     End Sub
@@ -494,6 +507,10 @@ Public Class FRM_Tunnel3D
             UpdateDGV_TBseg(t, DGV_BOLTS)
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
+            If Me.CBX_LINE.SelectedIndex >= 0 Then
+                UpdateDGV_TBseg(u.Items(Me.CBX_LINE.SelectedIndex), DGV_BOLTS)
+            End If
         End Try
 
     End Sub
