@@ -114,9 +114,10 @@ Public Class FRM_TunnelGaskets
         End If
 
         ' A new TAG is taken so the copy doesn't keep the tag of the gasket it was cloned from.
-        gasket.TAG = MOD_SegmentalLining.TunnelRingTemplate.GetNextTag
+        gasket.TAG = MOD_TunnelGasket.TunnelGasket.GetNextTag
         VAL.GASKETS.Add(gasket)
         LST.Items.Add(gasket.Name)
+        LST.Enabled = True
         ' Selecting the new entry fires LST_SelectedIndexChanged, which fills the editor with it.
         LST.SelectedIndex = LST.Items.Count - 1
         BTN_DELETE.Enabled = True
