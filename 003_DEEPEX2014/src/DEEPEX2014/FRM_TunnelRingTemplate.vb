@@ -147,6 +147,7 @@ Public Class FRM_TunnelRingTemplate
         T.NAME = "T" & val.RINGTEMPLATES.Count + 1
         val.RINGTEMPLATES.Add(T)
         LST.Items.Add(T.NAME)
+        LST.Enabled = True
         LST.SelectedIndex = LST.Items.Count - 1
         BTN_DELETE.Enabled = True
         BTN_Clone.Enabled = True
