@@ -83,7 +83,7 @@ Partial Module MODgraphs
             Xo = Xo + 25
         End If
         ' The bold header font takes its family and size from the title font, not the cell font.
-        Dim MyFontCellsBold As New Font(MyFontTitle.FontFamily.ToString, MyFontTitle.Size, FontStyle.Bold)
+        Dim MyFontCellsBold As New Font(MyFontTitle.FontFamily, MyFontTitle.Size, FontStyle.Bold)
         xx = Yo
         X = Yo
         Ytop = Xo
@@ -203,7 +203,7 @@ Partial Module MODgraphs
             g.DrawString(SLabel, MyFontTitle, Tsolid, Yo, Xo)
             Xo = Xo + 25
         End If
-        Dim MyFontCellsBold As New Font(MyFontTitle.FontFamily.ToString, MyFontTitle.Size, FontStyle.Bold)
+        Dim MyFontCellsBold As New Font(MyFontTitle.FontFamily, MyFontTitle.Size, FontStyle.Bold)
 
         xx = Yo
         X = Yo
