@@ -249,7 +249,7 @@ L0:
                 End If
             End If
 
-            Dim newFont As New Font(MyFontSmall.FontFamily.ToString, 6 + fontExtraSize)
+            Dim newFont As New Font(MyFontSmall.FontFamily, 6 + fontExtraSize)
             For i = 0 To Umax
                 ' A label is drawn only where the zone changes and at least 20 px below the
                 ' previous label. oldval starts at 0, so the first classified zone can be
