@@ -75,9 +75,9 @@ Public Class FRM_SlabSections
         Me.ShowDialog()
         ' Hide in BTNOk_Click ends ShowDialog. GetVals is True only when OK was pressed.
         If GetVals Then
-            ' Name, h, materials and bars are read once more for the row still selected. Math.Max
-            ' maps a missing selection (-1) to the first section.
-            GetForm(MyC1(Math.Max(LST_ConcreteSections.SelectedIndex, 0)))
+            ' Name, h, materials and bars are read once more for the row still selected. With no
+            ' selection (-1) nothing is read.
+            If LST_ConcreteSections.SelectedIndex >= 0 Then GetForm(MyC1(LST_ConcreteSections.SelectedIndex))
             NumC = MyC1.GetUpperBound(0)
             ' The shared array grows or shrinks to match the working list, and slots added by the
             ' resize start as Nothing.
@@ -145,8 +145,8 @@ Public Class FRM_SlabSections
         TXT_C.Text = W1.C
         ' CBX_ConcMat and CBX_RebarMat are set after the strength boxes, so their change handlers
         ' overwrite fc' and fy with the chosen material's values.
-        CBX_Fc.SelectedIndex = W1.ConcMatIndex
-        CBX_fyRebar.SelectedIndex = W1.RebarMatIndex
+        If W1.ConcMatIndex < CBX_Fc.Items.Count Then CBX_Fc.SelectedIndex = W1.ConcMatIndex
+        If W1.RebarMatIndex < CBX_fyRebar.Items.Count Then CBX_fyRebar.SelectedIndex = W1.RebarMatIndex
         CBX_ConcMat.SelectedIndex = W1.ConcMatIndex
         CBX_RebarMat.SelectedIndex = W1.RebarMatIndex
 
@@ -264,7 +264,7 @@ Public Class FRM_SlabSections
         W2 = LST_ConcreteSections.SelectedIndex
         ' With a single section the upper bound is 0, so the last remaining section can never be
         ' deleted.
-        If NumSegments > 0 Then
+        If NumSegments > 0 AndAlso W2 >= 0 Then
             ' Deleting the last entry needs no shifting, only the truncation below.
             If W2 < NumSegments Then
                 For i = W2 To NumSegments - 1
@@ -322,7 +322,7 @@ Public Class FRM_SlabSections
         Rebar_Index = CBX_Rx.SelectedIndex
         Rebar_Dsgn = CBX_Rx.SelectedItem
 
-        If Rebar_Index >= 0 Then
+        If Rebar_Index >= 0 AndAlso Main_S_index >= 0 Then
             MyC1(Main_S_index).Rx(0) = RebarFrom(Rebars, Rebar_Dsgn)
         End If
 
@@ -338,7 +338,7 @@ Public Class FRM_SlabSections
         Rebar_Index = CBX_Ry.SelectedIndex
         Rebar_Dsgn = CBX_Ry.SelectedItem
 
-        If Rebar_Index >= 0 Then
+        If Rebar_Index >= 0 AndAlso Main_S_index >= 0 Then
             MyC1(Main_S_index).Ry(0) = RebarFrom(Rebars, Rebar_Dsgn)
         End If
     End Sub
@@ -401,7 +401,7 @@ Public Class FRM_SlabSections
             ValidateNumber(sender)
             S1 = sender.Text
             Num1 = TXT_Hf.Text
-            MyC1(LST_ConcreteSections.SelectedIndex).h = Num1
+            If LST_ConcreteSections.SelectedIndex >= 0 Then MyC1(LST_ConcreteSections.SelectedIndex).h = Num1
         Catch ex As Exception
             e.Cancel = True
             ErrorProvider1.SetError(sender, ex.Message)
@@ -423,7 +423,7 @@ Public Class FRM_SlabSections
             ValidateNumber(sender)
             S1 = sender.Text
             Num1 = TXT_C.Text
-            MyC1(LST_ConcreteSections.SelectedIndex).C = Num1
+            If LST_ConcreteSections.SelectedIndex >= 0 Then MyC1(LST_ConcreteSections.SelectedIndex).C = Num1
         Catch ex As Exception
             e.Cancel = True
             ErrorProvider1.SetError(sender, ex.Message)
