@@ -307,7 +307,7 @@ Public Class FRM_CustomUpress
         End If
         If ok Then
             nTEXT2 = CLng(sender.Text)
-            If nTEXT2 < 0 Then
+            If CDbl(sender.Text) < 0 Then
                 Throw New Exception("Enter a positive value")
             End If
         End If
