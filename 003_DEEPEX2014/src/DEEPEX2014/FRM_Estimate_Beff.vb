@@ -172,7 +172,7 @@ Public Class FRM_Estimate_Beff
 
         If IsNum Then
             Dim i = CLng(sender.Text)
-            If i < 0 Then
+            If CDbl(sender.Text) < 0 Then
                 Throw New Exception("Enter a positive value")
             Else
             End If
