@@ -471,7 +471,7 @@ NextIndex:
         If IsNumeric(myVal) = False Then Throw New Exception("Enter a numeric value")
         If IsNumeric(myVal) Then
             Dim number As Long = sender.Text
-            If (number < 0) Then Throw New Exception("Enter a positive value")
+            If (CDbl(sender.Text) < 0) Then Throw New Exception("Enter a positive value")
         End If
     End Sub
     Private Sub ValidateNumber(sender As Object)
