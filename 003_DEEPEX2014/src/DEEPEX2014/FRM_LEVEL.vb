@@ -395,10 +395,9 @@ Public Class FRM_LEVEL
         End If
 
         If bNumber Then
-            ' The text is rounded to a whole number before the sign check. For example, "-0.4"
-            ' becomes 0 and passes.
+            ' The sign check keeps the fraction, so "-0.4" is rejected.
             Dim V1 As Long = sender.Text
-            If V1 < 0 Then
+            If CDbl(sender.Text) < 0 Then
                 Throw New Exception("Enter a positive value")
             End If
         End If
