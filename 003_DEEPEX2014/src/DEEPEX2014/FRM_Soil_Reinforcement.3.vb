@@ -459,7 +459,7 @@ Partial Public Class FRM_Soil_Reinforcement
             Throw New Exception("Enter a numeric value")
         Else
             Dim i As Long = sender.Text
-            If i < 0 Then
+            If CDbl(sender.Text) < 0 Then
                 Throw New Exception("Enter a positive value")
             End If
         End If
