@@ -492,9 +492,8 @@ Partial Public Class FRM_Wizard
     Private Sub ValidatePositiveNumber(sender As System.Object)
         If sender.Text.Length = 0 Then Throw New System.Exception("This is a required field")
         If Not IsNumeric(sender.Text) Then Throw New System.Exception("Enter a numeric value")
-        ' CLng rounds before the sign test, so -0.4 becomes 0 and is accepted. Numeric text beyond
-        ' the Long range throws an overflow, and the caller shows that exception's message.
-        If IsNumeric(sender.Text) AndAlso CLng(sender.Text) < 0 Then Throw New System.Exception("Enter a positive value")
+        ' The sign test keeps the fraction, so -0.4 is rejected.
+        If IsNumeric(sender.Text) AndAlso CDbl(sender.Text) < 0 Then Throw New System.Exception("Enter a positive value")
     End Sub
 
     Private Sub TXT_DUR_Validated(sender As Object, e As EventArgs) Handles TXT_DUR.Validated
