@@ -508,7 +508,7 @@ Public Class ProjectData_DS
 
         If (bNumeric) Then
             Dim value As Long = sender.Text
-            If value < 0 Then
+            If CDbl(sender.Text) < 0 Then
                 Throw New Exception("Enter a positive value")
             End If
         End If
