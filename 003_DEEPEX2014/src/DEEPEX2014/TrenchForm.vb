@@ -169,10 +169,10 @@ Public Class TrenchForm
             Throw New System.Exception("Enter a numeric value")
         End If
         If isNum Then
-            ' CLng rounds before the sign test, so -0.4 becomes 0 and is accepted; values too
-            ' large for a Long throw and show as a field error.
+            ' Values too large for a Long throw and show as a field error; the sign test keeps the
+            ' fraction, so -0.4 is rejected.
             lValue = CLng(sender.Text)
-            If lValue < 0 Then
+            If CDbl(sender.Text) < 0 Then
                 Throw New System.Exception("Enter a positive value")
             End If
         End If
