@@ -103,7 +103,7 @@ Public Class WaterData
         If IsNumber Then
             Dim Value As Long = CLng(sender.Text)
 
-            If Value < 0 Then
+            If CDbl(sender.Text) < 0 Then
                 Throw New System.Exception("Enter a positive value")
             End If
 
