@@ -156,7 +156,7 @@ Public Class FRM_EditLineLoad
         A = sender.Text
         If IsNumeric(A) Then
             V = CLng(sender.Text)
-            If V < 0 Then
+            If CDbl(sender.Text) < 0 Then
                 Throw New Exception("Enter a positive value")
             End If
         Else
