@@ -249,7 +249,7 @@ Public Class ProjectData
         End If
         If IsNumber Then
             switch = CLng(sender.Text)
-            If switch < 0 Then
+            If CDbl(sender.Text) < 0 Then
                 Throw New Exception("Enter a positive value")
             End If
         End If
