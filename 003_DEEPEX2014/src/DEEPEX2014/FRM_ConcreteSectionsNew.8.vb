@@ -133,13 +133,13 @@ recalcError:
     End Sub
 
     ''' <summary>
-    ''' UserDeletingRow fires before the grid drops the row, so CurrentRow still points at the row
-    ''' being deleted and its index matches SteelBMS.
+    ''' UserDeletingRow fires before the grid drops the row, so the index of the row being deleted
+    ''' still matches SteelBMS.
     ''' </summary>
     Private Sub DGR_SteelBeams_RowDeleting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowCancelEventArgs) Handles DGR_SteelBeams.UserDeletingRow
         On Error Resume Next
         Dim T As Integer = LST_ConcreteSections.SelectedIndex
-        Dim R As Integer = DGR_SteelBeams.CurrentRow.Index
+        Dim R As Integer = e.Row.Index
         MyC1(T).SteelBMS.RemoveAt(R)
         ResetDetailedSection(T)
         SCL = DetailSec(T).SetDrawScale(0, 0, PIC_Draw1.Height, PIC_Draw1.Width, LocalInfo)
