@@ -195,7 +195,7 @@ Public Class FRM_CustomGraphData
     Private Sub DGR_L_UserDeletingRow(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DGR_L.UserDeletingRow
         Dim n, l As Integer
         Dim Msg As String
-        n = DGR_L.CurrentCell.RowIndex
+        n = e.Row.Index
         l = DGR_L.Rows.Count - 1
         If DGR_L.Rows(l).IsNewRow Then l = l - 1
         ' The first and last points are protected so a graph always keeps both ends.
@@ -208,15 +208,18 @@ Public Class FRM_CustomGraphData
             MsgBox(Msg, , MyProgName + ": Row can not be deleted")
             e.Cancel = True
         Else
-            Dim r As Integer = e.Row.Index
+            DelRow = n
         End If
     End Sub
+    ' The removed row's index is -1 once it is gone, so it is kept as the user deletes it.
+    Private DelRow As Integer = -1
     ''' <summary>
     ''' Both arrays lose the same index so elevations and values stay paired.
     ''' </summary>
     Private Sub DGR_L_UserDeletedRow(sender As Object, e As DataGridViewRowEventArgs) Handles DGR_L.UserDeletedRow
         Try
-            Dim r As Integer = DGR_L.CurrentRow.Index
+            Dim r As Integer = e.Row.Index
+            If r < 0 Then r = DelRow
             Dim k As Integer = LST.SelectedIndex
             Call Array_RemoveItem(MyGraphs(k).MyVAL, r)
             Call Array_RemoveItem(MyGraphs(k).MyZ, r)
