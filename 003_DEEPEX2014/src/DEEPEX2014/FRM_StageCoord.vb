@@ -342,7 +342,7 @@ Public Class FRM_StageCoord
 
     Private Sub DGR_L_UserDeletingRow(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewRowCancelEventArgs) Handles DGR_L.UserDeletingRow
         Dim n As Integer
-        n = DGR_L.CurrentCell.RowIndex
+        n = e.Row.Index
         Dim N1 As Integer = DGR_L.Rows.Count - 1
         ' The first row is the ProjectInfo.Left end and the last is the point at the wall;
         ' refusing both keeps the two ends of the surface.
@@ -671,7 +671,7 @@ Public Class FRM_StageCoord
 
     Private Sub DGR_R_UserDeletingRow(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewRowCancelEventArgs) Handles DGR_R.UserDeletingRow
         Dim n As Integer
-        n = DGR_R.CurrentCell.RowIndex
+        n = e.Row.Index
         Dim N1 As Integer = DGR_R.Rows.Count - 1
 
         If n = 0 Then
@@ -808,7 +808,7 @@ Public Class FRM_StageCoord
 
     Private Sub DGR_RR_UserDeletingRow(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewRowCancelEventArgs) Handles DGRRR.UserDeletingRow
         Dim n As Integer
-        n = DGRRR.CurrentCell.RowIndex
+        n = e.Row.Index
         Dim N1 As Integer = DGRRR.Rows.Count - 1
         If n = 0 Then
             Dim str As String
