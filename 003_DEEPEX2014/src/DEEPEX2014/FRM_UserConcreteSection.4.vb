@@ -196,7 +196,7 @@ Err1:
     ''' </summary>
     Private Sub DGR_SteelBeams_RowDeleting(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DGR_SteelBeams.UserDeletingRow
         On Error Resume Next
-        Dim n As Integer = DGR_SteelBeams.CurrentRow.Index
+        Dim n As Integer = e.Row.Index
         MyC1.SteelBMS.RemoveAt(n)
         ResetDetailedSection()
 
