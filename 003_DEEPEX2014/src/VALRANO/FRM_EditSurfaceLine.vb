@@ -404,7 +404,7 @@ Public Class FRM_EditSurfaceLine
     End Sub
 
     Private Sub DGR_L_UserDeletingRow(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewRowCancelEventArgs) Handles DGR_L.UserDeletingRow
-        Dim i As Integer = DGR_L.CurrentCell.RowIndex
+        Dim i As Integer = e.Row.Index
         Dim ntot As Integer = DGR_L.Rows.Count - 1
         If DGR_L.Rows(ntot).IsNewRow Then ntot = ntot - 1
         Dim k As Integer
