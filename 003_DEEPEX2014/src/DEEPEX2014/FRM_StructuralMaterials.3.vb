@@ -136,8 +136,8 @@ Partial Public Class FRM_StructuralMaterials
                     LST_CONC.SelectedIndex = 0
                     LST_STL.SelectedIndex = nMat
                     LST_REB.SelectedIndex = 0
-                    LST_User.SelectedIndex = 0
-                    LST_WOOD.SelectedIndex = 0
+                    LST_User.SelectedIndex = If(LST_User.Items.Count > 0, 0, -1)
+                    LST_WOOD.SelectedIndex = If(LST_WOOD.Items.Count > 0, 0, -1)
                     If OptRemoveTabs = True Then
                         TabCon.TabPages.Remove(Tab_Concrete)
                         TabCon.TabPages.Remove(Tab_Rebar)
@@ -148,8 +148,8 @@ Partial Public Class FRM_StructuralMaterials
                     LST_CONC.SelectedIndex = nMat
                     LST_STL.SelectedIndex = 0
                     LST_REB.SelectedIndex = 0
-                    LST_User.SelectedIndex = 0
-                    LST_WOOD.SelectedIndex = 0
+                    LST_User.SelectedIndex = If(LST_User.Items.Count > 0, 0, -1)
+                    LST_WOOD.SelectedIndex = If(LST_WOOD.Items.Count > 0, 0, -1)
                     If OptRemoveTabs = True Then
                         TabCon.TabPages.Remove(Tab_Steel)
                         TabCon.TabPages.Remove(Tab_Rebar)
@@ -160,8 +160,8 @@ Partial Public Class FRM_StructuralMaterials
                     LST_CONC.SelectedIndex = 0
                     LST_STL.SelectedIndex = 0
                     LST_REB.SelectedIndex = nMat
-                    LST_User.SelectedIndex = 0
-                    LST_WOOD.SelectedIndex = 0
+                    LST_User.SelectedIndex = If(LST_User.Items.Count > 0, 0, -1)
+                    LST_WOOD.SelectedIndex = If(LST_WOOD.Items.Count > 0, 0, -1)
                     If OptRemoveTabs = True Then
                         TabCon.TabPages.Remove(Tab_Concrete)
                         TabCon.TabPages.Remove(Tab_Steel)
@@ -174,7 +174,7 @@ Partial Public Class FRM_StructuralMaterials
                     LST_STL.SelectedIndex = 0
                     LST_REB.SelectedIndex = 0
                     LST_User.SelectedIndex = nMat
-                    LST_WOOD.SelectedIndex = 0
+                    LST_WOOD.SelectedIndex = If(LST_WOOD.Items.Count > 0, 0, -1)
                     If OptRemoveTabs = True Then
                         TabCon.TabPages.Remove(Tab_Concrete)
                         TabCon.TabPages.Remove(Tab_Steel)
@@ -186,7 +186,7 @@ Partial Public Class FRM_StructuralMaterials
                     LST_CONC.SelectedIndex = 0
                     LST_STL.SelectedIndex = 0
                     LST_REB.SelectedIndex = 0
-                    LST_User.SelectedIndex = 0
+                    LST_User.SelectedIndex = If(LST_User.Items.Count > 0, 0, -1)
                     LST_WOOD.SelectedIndex = nMat
                     If OptRemoveTabs = True Then
                         TabCon.TabPages.Remove(Tab_Concrete)
@@ -198,7 +198,7 @@ Partial Public Class FRM_StructuralMaterials
                     LST_CONC.SelectedIndex = 0
                     LST_STL.SelectedIndex = 0
                     LST_REB.SelectedIndex = 0
-                    LST_User.SelectedIndex = 0
+                    LST_User.SelectedIndex = If(LST_User.Items.Count > 0, 0, -1)
                     LST_GFRP.SelectedIndex = nMat
                     If OptRemoveTabs = True Then
                         TabCon.TabPages.Remove(Tab_Concrete)
