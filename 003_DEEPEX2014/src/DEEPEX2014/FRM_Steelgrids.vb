@@ -597,15 +597,13 @@ Public Class FRM_Steelgrids
     End Sub
 
     ''' <summary>
-    ''' Rejects empty, non-numeric and negative text; zero is accepted. Conversion to Long rounds,
-    ''' so -0.4 becomes 0 and passes. Text beyond the Long range throws OverflowException, which
-    ''' callers show like any other error.
+    ''' Rejects empty, non-numeric and negative text, such as "-0.4"; zero is accepted.
     ''' </summary>
     Private Sub ValidatePositiveNumber(ByVal sender As Object)
 
         Dim NumString As String
         Dim IsNumber As Boolean
-        Dim NumLong As Long
+        Dim NumLong As Double
 
         If sender.Text.Length = 0 Then
             Throw New Exception("This is a required field")
