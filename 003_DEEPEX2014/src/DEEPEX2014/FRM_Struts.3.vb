@@ -122,12 +122,12 @@ Partial Public Class FRM_Struts
             MyST1(MyN).BM.IsFlat = False
         End If
 
-        ' The stored rotation is set by the flat option alone: 0 when flat, 90 otherwise,
-        ' replacing what was read from TXT_AngleB above.
+        ' The stored rotation follows the orientation option: 90 when flat, 0 when vertical,
+        ' and the angle read from TXT_AngleB above for a custom rotation.
         If MyST1(MyN).BM.IsFlat Then
-            MyST1(MyN).BM.Rotation = 0
-        Else
             MyST1(MyN).BM.Rotation = 90
+        ElseIf RB_IsVertical.Checked Then
+            MyST1(MyN).BM.Rotation = 0
         End If
 
         MyST1(MyN).MyColor = BTN_FreeColor.BackColor
@@ -316,8 +316,8 @@ Partial Public Class FRM_Struts
                     End If
                 Else
                     ' Without results no prompt is needed; the name and list entry follow the new
-                    ' steel section only when the strut was a beam or a custom one.
-                    If MyST1(nn).BM.Type = 0 Or MyST1(nn).BM.IsCustom Then
+                    ' steel section when the strut was a beam, a pipe, a hollow section or a custom one.
+                    If MyST1(nn).BM.Type = 0 Or MyST1(nn).BM.Type = 1 Or MyST1(nn).BM.Type = 2 Or MyST1(nn).BM.IsCustom Then
                         MyST1(nn).BM.Type = 0
                         MyST1(nn).BM.IsCustom = False
                         Dim newName = CBX_SteelSection.Text
@@ -633,7 +633,7 @@ Partial Public Class FRM_Struts
         Try
             For N = 0 To LST_Struts.Items.Count - 1
 
-                If StrComp(MyV, InitialCode, CompareMethod.Text) = 0 Then
+                If N <> nnode AndAlso StrComp(MyV, LST_Struts.Items(N).ToString, CompareMethod.Text) = 0 Then
                     Throw New Exception("This section name already exists. Enter another name.")
                 Else
 
