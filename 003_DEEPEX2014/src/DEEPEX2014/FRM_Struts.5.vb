@@ -27,7 +27,7 @@ Partial Public Class FRM_Struts
             e.Handled = True
         ElseIf e.KeyChar = ChrW(13) Then
             'invio
-            Dim Strut1 As Integer = LST_Struts.SelectedIndex
+            Dim Strut1 As Integer = Math.Max(LST_Struts.SelectedIndex, 0)
             MyST1(Strut1).BM.Section = MyStr1
             CBX_Pipe.Text = MyStr1
             PipeSectionEnter(MyStr1)
@@ -273,8 +273,7 @@ Partial Public Class FRM_Struts
         Try
             If Me.RB_IsPipe.Checked Then
                 Dim PipeDes As String = CBX_Pipe.Text 'questo è il nome della sezione assegnata
-                ' Any exception from either path is discarded, so a failed apply leaves the form
-                ' as it was without a message.
+                ' Any exception from either path is reported in a message box.
                 PipeSectionEnter(PipeDes, True)
             End If
             If Me.RB_IsBeam.Checked Then
@@ -284,7 +283,7 @@ Partial Public Class FRM_Struts
 
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message, vbOKOnly, MyProgName & ":  Warning")
         End Try
     End Sub
 
@@ -401,14 +400,14 @@ Partial Public Class FRM_Struts
 
         ' The last remaining strut is never deleted. Later entries shift down one place before the
         ' array shrinks.
-        If N1 > 0 Then
+        If N1 > 0 AndAlso D >= 0 Then
             For Loop1 = D To N1 - 1
                 MyST1(Loop1) = MyST1(Loop1 + 1)
             Next
             ReDim Preserve MyST1(N1 - 1)
             LST_Struts.Items.RemoveAt(D)
 
-            MyLst.Remove(D)
+            MyLst.RemoveAt(D)
 
         End If
 
