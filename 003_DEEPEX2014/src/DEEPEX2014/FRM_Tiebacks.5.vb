@@ -243,10 +243,10 @@ Partial Class FRM_Tiebacks
             Dim i1, i2, flen As Integer
             i1 = Des.IndexOf("(")
             i2 = Des.IndexOf(")")
-            ' Deletes from the character before "(" through ")", so "PM 114.3(X)X6" becomes "PM
+            ' Deletes from "(" through ")", so "PM 114.3(X)X6" becomes "PM
             ' 114.3X6". Only the first pair is removed.
-            flen = i2 - i1 + 2
-            If i1 > 0 AndAlso i2 > i1 Then Des = Des.Remove(i1 - 1, flen)
+            flen = i2 - i1 + 1
+            If i1 > 0 AndAlso i2 > i1 Then Des = Des.Remove(i1, flen)
         End If
         If StrComp(TEST, "PM", vbTextCompare) = 0 Or Des.StartsWith("CHS") Then
             Cnt = 2
@@ -357,13 +357,17 @@ Partial Class FRM_Tiebacks
         If overide0 = Windows.Forms.DialogResult.OK Then
             Dim file As Integer = 189
             ' SAVE AS A TIEBACK
-            On Error Resume Next
-            Dim mystring As String = TiebackToDatabase(MyTB1(idex), MyVersion, Project3D.GeneralInfo, "~")
-            ' File number 189 is closed first in case an earlier operation left it open.
-            FileClose(file)
-            FileOpen(file, MyDialog.FileName, OpenMode.Output)
-            PrintLine(file, mystring)
-            FileClose(file)
+            Try
+                Dim mystring As String = TiebackToDatabase(MyTB1(idex), MyVersion, Project3D.GeneralInfo, "~")
+                ' File number 189 is closed first in case an earlier operation left it open.
+                FileClose(file)
+                FileOpen(file, MyDialog.FileName, OpenMode.Output)
+                PrintLine(file, mystring)
+                FileClose(file)
+            Catch ex As Exception
+                FileClose(file)
+                MsgBox(ex.Message, vbOKOnly, MyProgName & ":  Note")
+            End Try
         End If
     End Sub
     Private Sub tplLoad_Click(sender As Object, e As EventArgs) Handles BTN_DataBase.Click
