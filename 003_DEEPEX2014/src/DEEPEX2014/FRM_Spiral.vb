@@ -67,9 +67,12 @@ Public Class FRM_Spiral
         Me.ShowDialog()
 
         If Me.GetVals = True Then
-            ' If every correction was deleted, S is Nothing and MySite.MySpirals is left as it
-            ' was.
-            If S Is Nothing Then Exit Sub
+            ' If every correction was deleted, S is Nothing and MySite.MySpirals is cleared.
+            If S Is Nothing Then
+                MySite.MySpirals = Nothing
+                MySite.ExamineSpiralCorrectionIndexes(L1)
+                Exit Sub
+            End If
             N = S.GetUpperBound(0)
             ReDim MySite.MySpirals(N)
             For I = 0 To N
