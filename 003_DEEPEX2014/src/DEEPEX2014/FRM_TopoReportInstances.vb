@@ -320,6 +320,7 @@ Public Class FRM_TopoReportInstances
             LL(i).ImagePathList.Add(newfile)
         Catch ex As Exception
             'error reading the image file
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
