@@ -136,10 +136,17 @@ Public Class FRM_ProjectArea
         DGV_Int.Item(1, numRow).Value = 0
     End Sub
 
+    ' The removed row's index is -1 once it is gone, so it is kept as the user deletes it.
+    Private DelRow As Integer = -1
+    Private Sub DGV_DeletingRow(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DGV_Int.UserDeletingRow, DGV_EXT.UserDeletingRow
+        DelRow = e.Row.Index
+    End Sub
+
     Private Sub DGV_INT_DeletedRow(sender As Object, e As DataGridViewRowEventArgs) Handles DGV_Int.UserDeletedRow
 
         Dim row = LST.SelectedIndex
         Dim nRow = e.Row.Index
+        If nRow < 0 Then nRow = DelRow
         If nRow < 0 Then Exit Sub
         p.IntHoles(row).PT.RemoveAt(nRow)
     End Sub
@@ -153,6 +160,7 @@ Public Class FRM_ProjectArea
     End Sub
     Private Sub DGV_EXT_DeleteRow(sender As Object, e As DataGridViewRowEventArgs) Handles DGV_EXT.UserDeletedRow
         Dim nRow = e.Row.Index
+        If nRow < 0 Then nRow = DelRow
         If nRow < 0 Then Exit Sub
         p.Perimeter.PT.RemoveAt(nRow)
 
