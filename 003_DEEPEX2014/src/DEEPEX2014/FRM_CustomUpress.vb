@@ -299,14 +299,12 @@ Public Class FRM_CustomUpress
         If sender.Text.Length = 0 Then
             Throw New Exception("This is a required field")
         End If
-        Dim nTEXT2 As Long
         Dim T2 As String = sender.Text
         Dim ok As Boolean = IsNumeric(T2)
         If Not ok Then
             Throw New Exception("Enter a numeric value")
         End If
         If ok Then
-            nTEXT2 = CLng(sender.Text)
             If CDbl(sender.Text) < 0 Then
                 Throw New Exception("Enter a positive value")
             End If
