@@ -171,7 +171,6 @@ Public Class FRM_Estimate_Beff
         If Not IsNum Then Throw New Exception("Enter a numeric value")
 
         If IsNum Then
-            Dim i = CLng(sender.Text)
             If CDbl(sender.Text) < 0 Then
                 Throw New Exception("Enter a positive value")
             Else
