@@ -470,7 +470,6 @@ NextIndex:
         myVal = sender.Text
         If IsNumeric(myVal) = False Then Throw New Exception("Enter a numeric value")
         If IsNumeric(myVal) Then
-            Dim number As Long = sender.Text
             If (CDbl(sender.Text) < 0) Then Throw New Exception("Enter a positive value")
         End If
     End Sub
