@@ -396,7 +396,6 @@ Public Class FRM_LEVEL
 
         If bNumber Then
             ' The sign check keeps the fraction, so "-0.4" is rejected.
-            Dim V1 As Long = sender.Text
             If CDbl(sender.Text) < 0 Then
                 Throw New Exception("Enter a positive value")
             End If
