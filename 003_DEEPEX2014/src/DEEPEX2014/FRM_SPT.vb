@@ -318,10 +318,7 @@ BadExit:
     End Sub
 
     Private Sub DGV2_UserDeletingRow(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowCancelEventArgs) Handles DGV.UserDeletingRow
-        Dim iRow, nSEC, nRow As Integer
-        iRow = e.Row.Index
-        nSEC = BoringList.SelectedIndex
-        nRow = DGV.Rows.Count
+        Dim nRow As Integer = DGV.Rows.Count
         If DGV.AllowUserToAddRows Then nRow = nRow - 1
         ' Refuses to delete when only one row is left.
         If nRow <= 1 Then
