@@ -29,8 +29,7 @@ Public Class FRM_RidershipResponseHolder
         LAB_CUR5.Text = LAB_CUR1.Text
         ShowDialog()
         If GetVals = True Then
-            ' The text boxes were already converted successfully when OK was pressed.
-            GetFRMbasic(OP)
+            ' OK already read the text boxes into OP.
             o = OP.Clone
         End If
     End Sub
