@@ -410,7 +410,7 @@ Partial Public Class FRM_Reports
         ' Reports.logoImage must already be set.
         Dim oldImage As Image = imgReportLogo.Image
         imgReportLogo.Image = New Bitmap(Reports.logoImage)
-        If Not (oldImage Is Nothing) AndAlso Not (oldImage Is Reports.logoImage) Then oldImage.Dispose()
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         template.logoFile = txtReportLogo.Text
     End Sub
 
