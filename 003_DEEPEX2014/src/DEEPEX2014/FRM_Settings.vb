@@ -7,8 +7,6 @@ Partial Public Class FRM_Settings
     Dim UserHasSpecifiedNewGeneralCodeSettingsB As Boolean = False
     Dim CodeSetting1 As Integer = -1
 
-    Private Declare Function DeleteObject Lib "gdi32.dll" (ByVal hObject As IntPtr) As Boolean
-
     ''' <summary>
     ''' Builds the controls without showing the dialog and passes the form, document and node to
     ''' AddControlFormToXml.
@@ -119,18 +117,9 @@ Partial Public Class FRM_Settings
         ' language numbers; a value outside the list throws ArgumentOutOfRangeException.
         Me.LST_Lang.SelectedIndex = ModMain.LangNumber
 
-        ' FromHbitmap builds a separate bitmap from the handle, so PIC_LOGO does not share
-        ' Reports.logoImage.
-        Dim hLogo As IntPtr = Reports.logoImage.GetHbitmap()
-        Try
-            Me.PIC_LOGO.Image = Image.FromHbitmap(hLogo)
-        Finally
-            Try
-                DeleteObject(hLogo)
-            Catch ex As EntryPointNotFoundException
-                ' Under Mono gdi32 maps to libgdiplus, which has no DeleteObject.
-            End Try
-        End Try
+        ' A new Bitmap is built, so PIC_LOGO does not share Reports.logoImage and no GDI handle
+        ' is left behind.
+        Me.PIC_LOGO.Image = New Bitmap(Reports.logoImage)
 
         ' Blocks until the user closes the dialog; everything the form needs must be set before
         ' this call.
