@@ -362,18 +362,9 @@ Partial Public Class FRM_Settings
         ' The picture changes only when a bitmap is returned, so the previous logo stays if none
         ' is chosen.
         If logoBitmap IsNot Nothing Then
-            ' FromHbitmap builds a new Image from the GDI handle, so the PictureBox does not share
-            ' the logoBitmap object.
-            Dim hLogo As IntPtr = logoBitmap.GetHbitmap()
-            Try
-                PIC_LOGO.Image = System.Drawing.Image.FromHbitmap(hLogo)
-            Finally
-                Try
-                    DeleteObject(hLogo)
-                Catch ex As EntryPointNotFoundException
-                    ' Under Mono gdi32 maps to libgdiplus, which has no DeleteObject.
-                End Try
-            End Try
+            ' A new Bitmap is built, so the PictureBox does not share the logoBitmap object and no
+            ' GDI handle is left behind.
+            PIC_LOGO.Image = New System.Drawing.Bitmap(logoBitmap)
         End If
     End Sub
 
