@@ -446,8 +446,7 @@ Partial Public Class FRM_Soil_Reinforcement
         Call MOD_Localization.InitFormLocale(Me)
     End Sub
     ''' <summary>
-    ''' Rejects empty, non-numeric and negative text by throwing. The sign test runs on the value
-    ''' converted to Long.
+    ''' Rejects empty, non-numeric and negative text, such as "-0.4", by throwing.
     ''' </summary>
     Private Sub ValidatePositiveNumber(ByVal sender As Object)
         If sender.Text.Length = 0 Then
@@ -458,7 +457,6 @@ Partial Public Class FRM_Soil_Reinforcement
         If IsNumber = False Then
             Throw New Exception("Enter a numeric value")
         Else
-            Dim i As Long = sender.Text
             If CDbl(sender.Text) < 0 Then
                 Throw New Exception("Enter a positive value")
             End If
