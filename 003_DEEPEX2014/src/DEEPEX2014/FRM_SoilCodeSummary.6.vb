@@ -178,11 +178,7 @@ Partial Public Class FRM_SoilCodeSummary
 
     End Sub
     Public Sub Form_VisibleChanged(sender As Object, e As EventArgs) Handles Me.VisibleChanged
-        If Me.Visible = False Then
-            VoiceOffForForm = False
-        Else
-            VoiceOffForForm = True
-        End If
+        VoiceOffForForm = Me.Visible
     End Sub
 
     Private Sub DGR_CellContentClick(sender As Object, e As DataGridViewCellEventArgs) Handles DGR.CellContentClick
