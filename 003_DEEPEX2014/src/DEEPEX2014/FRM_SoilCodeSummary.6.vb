@@ -157,18 +157,18 @@ Partial Public Class FRM_SoilCodeSummary
     End Sub
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Using SaveDia As New SaveFileDialog()
-        SaveDia.Title = "Save User Defined Design Approach to External File"
-        SaveDia.Filter = "Text tab delimited file (*.TXT)|*.TXT"
-        If SaveDia.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
-            Dim f As String = SaveDia.FileName
-            Try
+            SaveDia.Title = "Save User Defined Design Approach to External File"
+            SaveDia.Filter = "Text tab delimited file (*.TXT)|*.TXT"
+            If SaveDia.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
+                Dim f As String = SaveDia.FileName
+                Try
 
-                SaveExternalUserCodes(f)
+                    SaveExternalUserCodes(f)
 
-            Catch ex As Exception
+                Catch ex As Exception
 
-            End Try
-        End If
+                End Try
+            End If
         End Using
 
     End Sub
