@@ -626,7 +626,6 @@ Partial Public Class FRM_Struts
         Dim nnode As Integer
 
         Dim MyV As String = sender.text
-        Dim InitialCode As String = ""
 
         nnode = LST_Struts.SelectedIndex
 
