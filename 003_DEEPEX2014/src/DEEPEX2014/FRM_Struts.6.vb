@@ -227,6 +227,8 @@ Partial Public Class FRM_Struts
                     ' selection events that read MyST1(pos).
                     MyST1(pos) = NewStrut
                     LST_Struts.Items.Add(MyST1(pos).Name) ' sync(1): list
+                    ' MyLst keeps one entry per list row; -1 marks a strut that is not yet in the project.
+                    MyLst.Add(-1)
                     ' Set only after the item is added, because the index must exist in the list.
                     LST_Struts.SelectedIndex = pos ' sync(2): control box
                     ' LangNumber 1 selects the Italian messages.
