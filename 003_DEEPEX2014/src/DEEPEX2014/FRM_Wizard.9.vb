@@ -493,7 +493,7 @@ Partial Public Class FRM_Wizard
         If sender.Text.Length = 0 Then Throw New System.Exception("This is a required field")
         If Not IsNumeric(sender.Text) Then Throw New System.Exception("Enter a numeric value")
         ' The sign test keeps the fraction, so -0.4 is rejected.
-        If IsNumeric(sender.Text) AndAlso CDbl(sender.Text) < 0 Then Throw New System.Exception("Enter a positive value")
+        If CDbl(sender.Text) < 0 Then Throw New System.Exception("Enter a positive value")
     End Sub
 
     Private Sub TXT_DUR_Validated(sender As Object, e As EventArgs) Handles TXT_DUR.Validated
