@@ -171,14 +171,12 @@ Public Class FRM_ResultDiagram_new
                 End Try
             Case 15
                 Try
-                    Dim g As Drawing.Graphics = Me.CreateGraphics()
                     Dim gr As New GraphSetting
                     Dim Nwalls As Integer = Project3D.DesignSections(nSectionCur).GetNumberOfWalls()
                     ' The loop runs Nwalls + 1 times, reading Staging(0) through Staging(Nwalls).
                     For iwall As Integer = 0 To Nwalls
                         Draw_Clough_new(picker, 60, 40, Me.Width, Me.Height, Project3D.DesignSections(nSectionCur).Staging(iwall).S, Project3D.DesignSections(nSectionCur).ProjectInfo, True, gr, True, Drawing.Color.Red, Project3D.DesignSections(nSectionCur).MyInfo)
                     Next
-                    g.Dispose()
                 Catch ex As Exception
                 End Try
             Case 16 ''action diagram like theo
