@@ -298,7 +298,7 @@ Partial Public Class FRM_StructuralMaterials
                 DGR_Steel.Rows.Add()
                 DGR_Steel.Rows(I).HeaderCell.Value = I.ToString
                 DGR_Steel.Item(0, I).Value = M(I).Name
-                DGR_Steel.Item(1, I).Value = M(I).Ft(0)
+                DGR_Steel.Item(1, I).Value = SteelFtCell(M(I))
                 DGR_Steel.Item(2, I).Value = M(I).E
                 DGR_Steel.Item(3, I).Value = M(I).g
             Next
@@ -493,12 +493,19 @@ Partial Public Class FRM_StructuralMaterials
 
         End Try
     End Sub
+    ''' <summary>
+    ''' The first Ft entry shown in the steel grid, or Nothing when the material holds none.
+    ''' </summary>
+    Private Function SteelFtCell(ByVal M As MOD_Materials.StructuralMaterial) As Object
+        If M.Ft Is Nothing OrElse M.Ft.Length = 0 Then Return Nothing
+        Return M.Ft(0)
+    End Function
     Private Sub Update_DGR_SteelRow(ByRef M As MOD_Materials.StructuralMaterial, ByVal i As Integer)
         'fill
         Try
             DGR_Steel.Rows(i).HeaderCell.Value = i.ToString
             DGR_Steel.Item(0, i).Value = M.Name
-            DGR_Steel.Item(1, i).Value = M.Ft(0)
+            DGR_Steel.Item(1, i).Value = SteelFtCell(M)
             DGR_Steel.Item(2, i).Value = M.E
             DGR_Steel.Item(3, i).Value = M.g
         Catch ex As Exception
