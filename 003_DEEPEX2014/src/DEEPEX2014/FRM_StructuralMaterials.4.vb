@@ -492,7 +492,7 @@ Partial Public Class FRM_StructuralMaterials
 
         Try
             Me.DGR_Steel.Item(0, LayN).Value = Msteel(LayN).Name
-            Me.DGR_Steel.Item(1, LayN).Value = If(Msteel(LayN).Ft Is Nothing OrElse Msteel(LayN).Ft.Length = 0, Nothing, CObj(Msteel(LayN).Ft(0)))
+            Me.DGR_Steel.Item(1, LayN).Value = SteelFtCell(Msteel(LayN))
             Me.DGR_Steel.Item(2, LayN).Value = Msteel(LayN).E
             Me.DGR_Steel.Item(3, LayN).Value = Msteel(LayN).g
         Catch ex As Exception
@@ -544,7 +544,7 @@ Partial Public Class FRM_StructuralMaterials
             ' Row M may not exist yet, so a failure here is swallowed and the values are written
             ' again after Rows.Add.
             Me.DGR_Steel.Item(0, M).Value = Msteel(M).Name
-            Me.DGR_Steel.Item(1, M).Value = If(Msteel(M).Ft Is Nothing OrElse Msteel(M).Ft.Length = 0, Nothing, CObj(Msteel(M).Ft(0)))
+            Me.DGR_Steel.Item(1, M).Value = SteelFtCell(Msteel(M))
             Me.DGR_Steel.Item(2, M).Value = Msteel(M).E
             Me.DGR_Steel.Item(3, M).Value = Msteel(M).g
         Catch ex As Exception
@@ -555,7 +555,7 @@ Partial Public Class FRM_StructuralMaterials
 
         'Update datagrid
         Me.DGR_Steel.Item(0, M).Value = Msteel(M).Name
-        Me.DGR_Steel.Item(1, M).Value = If(Msteel(M).Ft Is Nothing OrElse Msteel(M).Ft.Length = 0, Nothing, CObj(Msteel(M).Ft(0)))
+        Me.DGR_Steel.Item(1, M).Value = SteelFtCell(Msteel(M))
         Me.DGR_Steel.Item(2, M).Value = Msteel(M).E
         Me.DGR_Steel.Item(3, M).Value = Msteel(M).g
         Update_STL_Panel(Msteel(M))
