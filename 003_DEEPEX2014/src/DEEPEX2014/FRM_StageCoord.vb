@@ -360,15 +360,13 @@ Public Class FRM_StageCoord
             Exit Sub
         End If
 
-        Dim nr As Integer
-        nr = e.Row.Index
         If iWLEFT < 0 Then
             ' e.Row.Index is used as the surface point index, which holds because the grid rows
             ' are filled one-to-one from the surface array.
-            Erase_SurfacePoint(Project3D.DesignSections(nSectionCur).Stages(LST_ST.SelectedIndex), nr, True)
+            Erase_SurfacePoint(Project3D.DesignSections(nSectionCur).Stages(LST_ST.SelectedIndex), n, True)
         Else
             With Project3D.DesignSections(nSectionCur).Staging(iWLEFT).S
-                Erase_SurfacePoint(.Item(LST_ST.SelectedIndex), nr, True)
+                Erase_SurfacePoint(.Item(LST_ST.SelectedIndex), n, True)
             End With
         End If
 
@@ -689,20 +687,17 @@ Public Class FRM_StageCoord
 
         End If
 
-        Dim nr, nR1 As Integer
-        nr = e.Row.Index
         If iWRIGHT < 0 Then
             With Project3D.DesignSections(nSectionCur)
 
-                nR1 = .Stages(LST_ST.SelectedIndex).SurfaceL.GetUpperBound(0)
-                Erase_SurfacePoint(.Stages(LST_ST.SelectedIndex), nr, False)
+                Erase_SurfacePoint(.Stages(LST_ST.SelectedIndex), n, False)
 
                 If Project3D.DesignSections(nSectionCur).UseRightWall Then
                     Try
                         ' The point removed from StagesR has the same index as the deleted row,
                         ' since its left surface is a point-for-point copy. Failures are
                         ' ignored, and the grid row is still removed.
-                        Erase_SurfacePoint(.StagesR(LST_ST.SelectedIndex), nr, True)
+                        Erase_SurfacePoint(.StagesR(LST_ST.SelectedIndex), n, True)
                     Catch ex As Exception
                     End Try
 
@@ -712,7 +707,7 @@ Public Class FRM_StageCoord
 
         Else
             With Project3D.DesignSections(nSectionCur)
-                Erase_SurfacePoint(.Stages(LST_ST.SelectedIndex), nr, False)
+                Erase_SurfacePoint(.Stages(LST_ST.SelectedIndex), n, False)
             End With
         End If
 
@@ -824,15 +819,12 @@ Public Class FRM_StageCoord
             Exit Sub
         End If
 
-        Dim nr, nR1 As Integer
-        nr = e.Row.Index
         With Project3D.DesignSections(nSectionCur)
-            nR1 = .Stages(LST_ST.SelectedIndex).SurfaceL.GetUpperBound(0)
             If Project3D.DesignSections(nSectionCur).UseRightWall Then
                 Try
-                    ' Only StagesR is changed here, at index nr; the grid removes its own
+                    ' Only StagesR is changed here, at index n; the grid removes its own
                     ' row once this handler returns without cancelling.
-                    Erase_SurfacePoint(.StagesR(LST_ST.SelectedIndex), nr, False)
+                    Erase_SurfacePoint(.StagesR(LST_ST.SelectedIndex), n, False)
                 Catch ex As Exception
                 End Try
 
