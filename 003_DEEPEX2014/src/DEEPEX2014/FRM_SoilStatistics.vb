@@ -967,7 +967,6 @@ Public Class FRM_SoilStatistics
         Dim i As Integer
         Dim Msg As String
         Dim resp As Integer
-        Dim ClearSectionResults As Boolean = True
 
         Try
             For i = 1 To MODsoils.Nsoils
@@ -978,13 +977,12 @@ Public Class FRM_SoilStatistics
             Flag = False
         End Try
 
-        If Flag = False And ClearSectionResults = True Then
+        If Flag = False Then
             Msg = "New soil information on existing layers has been entered." & vbCrLf
             Msg = Msg & "This will reset analysis results. " & vbCrLf
             Msg = Msg & "Do you want to proceed?"
             resp = MsgBox(Msg, MsgBoxStyle.OkCancel)
             If resp = MsgBoxResult.Ok Then
-                ClearSectionResults = False
                 Project3D.DesignSections(0).Staging(0).S(0).IsCalculated = False
             Else
                 Hide()
