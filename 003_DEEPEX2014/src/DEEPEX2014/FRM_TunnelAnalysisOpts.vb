@@ -80,11 +80,11 @@ Public Class FRM_TunnelAnalysisOpts
             ' Zero passes; only negatives are rejected.
             If TXT_tensionPerc.Text < 0 Then
                 MsgBox("Add a positive Numeric Value!", vbCritical)
-                TXT_tensionPerc.Text = 0.1
+                TXT_tensionPerc.Text = 10
             End If
         Else
             MsgBox("Add a positive Numeric Value!", vbCritical)
-            TXT_tensionPerc.Text = 0.1
+            TXT_tensionPerc.Text = 10
         End If
 
     End Sub
