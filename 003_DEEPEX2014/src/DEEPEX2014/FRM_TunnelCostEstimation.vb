@@ -75,6 +75,11 @@ Partial Public Class FRM_TunnelCostEstimation
     End Sub
 
     Private Sub BTNOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTNOk.Click
+        If Not (IsNumeric(TXT_CostCurve.Text) AndAlso IsNumeric(TXT_CostGEO.Text) AndAlso IsNumeric(TXT_CostLAB.Text) AndAlso IsNumeric(TXT_CostMAT.Text) _
+                AndAlso IsNumeric(TXT_InflactionFactor.Text) AndAlso IsNumeric(TXT_LocationFactor.Text)) Then
+            MsgBox("Please enter a number in each factor box.")
+            Return
+        End If
         GetVals = True
         ' Hiding the form ends ShowDialog and returns control to the constructor.
         Me.Hide()
