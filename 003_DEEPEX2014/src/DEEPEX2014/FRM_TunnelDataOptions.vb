@@ -32,6 +32,11 @@ Public Class FRM_TunnelDataOptions
     End Sub
 
     Private Sub BTNOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTNOk.Click
+        If Not IsNumeric(TXT_MinOffset.Text) Then
+            TXT_MinOffset.Focus()
+            TXT_MinOffset.SelectAll()
+            Exit Sub
+        End If
         GetVALS = True
         Me.Hide()
     End Sub
