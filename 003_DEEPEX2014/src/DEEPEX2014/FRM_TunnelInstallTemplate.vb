@@ -157,6 +157,7 @@ Partial Public Class FRM_TunnelInstallTemplate
         WhatCalledMe = "1: FormMain_New.vb . Me.MouseMove"
         Dim IsTheNewOver As Boolean
         Try
+            If e.Button <> MouseButtons.Middle Then UserIsZooming = False
             Xcur = e.X
             Zcur = e.Y
             ' DISPLAY THE POINT
@@ -197,6 +198,10 @@ Partial Public Class FRM_TunnelInstallTemplate
     End Sub
     Private Sub Me_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs) Handles PBX.MouseDown
         Dim detections As List(Of Integer)
+        If e.Button = MouseButtons.Middle Then
+            InitialX = Xcur
+            InitialZ = Zcur
+        End If
         Try
             Dim SupportElementNumberInside As Integer
             Dim itemSelected As Boolean
@@ -290,7 +295,7 @@ Partial Public Class FRM_TunnelInstallTemplate
         DrawRoutines123()
 
     End Sub
-    Public Sub Me_MouseRollerDrag(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
+    Public Sub Me_MouseRollerDrag(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove, PBX.MouseMove
 
 
         If DrawDeepEX2D.ResetClicks Then
@@ -314,6 +319,12 @@ Partial Public Class FRM_TunnelInstallTemplate
             Dim kZ As Double = InitialZ - Zcur
             MyLocalInfo.Top += kZ
             MyLocalInfo.Bottom += kZ
+
+            myLocalXY.Xmin = MyLocalInfo.Left
+            myLocalXY.Xmax = MyLocalInfo.Right
+            myLocalXY.Ymax = MyLocalInfo.Top
+            myLocalXY.Ymin = MyLocalInfo.Bottom
+            SetDrawingScales(myLocalXY, PBX.Width, PBX.Height, Xo, Zo)
 
             WhatCalledMe = "1: FormMain_New.vb . Me.MouseRollerDrag"
             DrawRoutines123()
@@ -369,18 +380,21 @@ Partial Public Class FRM_TunnelInstallTemplate
 
     End Sub
     Private Sub DrawRoutines123()
+        Dim targetG As Graphics = Nothing
         Try
 
             currentContext = BufferedGraphicsManager.Current
 
             ' A new off-screen buffer is allocated on every redraw. Everything is drawn into it
             ' and shown at once by Render.
-            myBuffer = currentContext.Allocate(PBX.CreateGraphics,
+            targetG = PBX.CreateGraphics
+            myBuffer = currentContext.Allocate(targetG,
               PBX.DisplayRectangle)
 
         Catch ex As Exception
 
         End Try
+        If myBuffer Is Nothing Then Exit Sub
         Dim g As Graphics = myBuffer.Graphics
 
         g.Clear(Color.Khaki)
@@ -414,6 +428,9 @@ Partial Public Class FRM_TunnelInstallTemplate
         End Try
 
         myBuffer.Render()
+        myBuffer.Dispose()
+        myBuffer = Nothing
+        If targetG IsNot Nothing Then targetG.Dispose()
 
     End Sub
 
@@ -560,6 +577,14 @@ Partial Public Class FRM_TunnelInstallTemplate
     End Function
 
     Private Sub BTNOk_Click(sender As Object, e As EventArgs) Handles BTNOk.Click
+        Dim fields As Control() = {TXT_FacePressureTop, TXT_FacePressureInc, TXT_SOILLOSS_BOT, TXT_SOILLOSS_TOP, TXT_WALLPRESSURE_INC, TXT_WALLPRESSURE_TOP, TXT_TBM_SEGMENTS}
+        For Each t In fields
+            If Not IsNumeric(t.Text) Then
+                MsgBox("Enter a numeric value.")
+                t.Focus()
+                Exit Sub
+            End If
+        Next
         GetVALS = True
         ' Hide ends ShowDialog, and the constructor reads GetVALS right after.
         Me.Hide()
@@ -675,6 +700,9 @@ Partial Public Class FRM_TunnelInstallTemplate
         tempTunnel.DeleteStage(S)
 
         TBC_Stages.TabPages.RemoveAt(S)
+        For i = 0 To TBC_Stages.TabPages.Count - 1
+            TBC_Stages.TabPages(i).Text = "Stage " & CStr(i)
+        Next
         ' Selects the previous tab, but never goes below 0.
         TBC_Stages.SelectedIndex = Math.Max(S - 1, 0)
 
@@ -1014,13 +1042,13 @@ Partial Public Class FRM_TunnelInstallTemplate
                 For i = 0 To MySP.Count - 1
                     If MySP(i).Type = 4 Then GoTo skipsupportelementindetectionpath
                     Try
-                        MySP(i).MySupport.DetectPath.GenerateFromSupport(MySP(i).MySupport, MyN, MyG, MyViewInfo, MySP(i).MySupport.DetectPath, Xo, Yo, SCLLOAD, P3.DesignSections(0), P3)
+                        MySP(i).MySupport.DetectPath.GenerateFromSupport(MySP(i).MySupport, MyN, MyG, MyViewInfo, MySP(i).MySupport.DetectPath, Xo, Yo, SCLLOADx, P3.DesignSections(0), P3)
                     Catch ex As Exception
                         ' On failure the path is recreated and generation is retried once. A
                         ' second failure reaches the outer Try and stops the loop for all
                         ' remaining elements.
                         MySP(i).MySupport.DetectPath = New DetectionPath(0, 0, 0, 0)
-                        MySP(i).MySupport.DetectPath.GenerateFromSupport(MySP(i).MySupport, MyN, MyG, MyViewInfo, MySP(i).MySupport.DetectPath, Xo, Yo, SCLLOAD, P3.DesignSections(0), P3)
+                        MySP(i).MySupport.DetectPath.GenerateFromSupport(MySP(i).MySupport, MyN, MyG, MyViewInfo, MySP(i).MySupport.DetectPath, Xo, Yo, SCLLOADx, P3.DesignSections(0), P3)
 
                     End Try
 skipsupportelementindetectionpath:
@@ -1068,6 +1096,7 @@ skipsupportelementindetectionpath:
 
         Catch ex As Exception
         End Try
+        PathPen.Dispose()
         Exit Sub
     End Sub
 
@@ -1163,7 +1192,7 @@ skipsupportelementindetectionpath:
     Private Sub GetTBMwizOpts(ByRef o As TBM3DFEMsettings)
 
         ' CDbl and CInt parse with the current culture and throw on empty or non-numeric text.
-        ' Nothing here catches that, and name, section and bolts are already written by then.
+        ' BTNOk_Click accepts only numeric text in these fields before GetForm runs.
         o.FacePressureTop = CDbl(TXT_FacePressureTop.Text)
         o.FacePressureIncrease = CDbl(TXT_FacePressureInc.Text)
         o.SoilLossPercentBottom = CDbl(TXT_SOILLOSS_BOT.Text)
