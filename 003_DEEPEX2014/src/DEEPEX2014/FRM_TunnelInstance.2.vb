@@ -333,9 +333,9 @@ Partial Public Class FRM_TunnelInstance
         t.Trains.Clear()
 
         GetTrainSectionTags(Ttemp)
-        Dim nSD As Integer = Project3D.DesignSections(nDesignSection).GetNumberOfStages()
+        Dim nSD As Integer = Project3D.DesignSections(GetMyDSparent(Project3D.DesignSections, nDesignSection)).GetNumberOfStages()
         For Each oT In Ttemp.Trains
-            ' Stage arrays are resized to the current design section's stage count. Clones are
+            ' Stage arrays are resized to the parent design section's stage count. Clones are
             ' added so that t does not share train objects with Ttemp.
             oT.ResetStages(nSD)
             t.Trains.Add(oT.Clone)
