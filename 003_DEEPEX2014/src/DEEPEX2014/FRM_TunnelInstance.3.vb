@@ -176,10 +176,10 @@ Partial Public Class FRM_TunnelInstance
         'Remove settings of stages that no longer exist
         Dim sn As Integer = COL_STG.Items.Count - 1
 
-        ' Walk backwards so RemoveAt does not skip entries. Settings whose stage index exceeds the
-        ' last listed stage are dropped, so COL_STG must be filled before this runs.
+        ' Walk backwards so RemoveAt does not skip entries. Settings whose stage index is negative
+        ' or exceeds the last listed stage are dropped, so COL_STG must be filled before this runs.
         For i = T.ConsolidationParam.Count - 1 To 0 Step -1
-            If T.ConsolidationParam(i).MyN > sn Then
+            If T.ConsolidationParam(i).MyN > sn OrElse T.ConsolidationParam(i).MyN < 0 Then
                 T.ConsolidationParam.RemoveAt(i)
             End If
         Next
@@ -390,15 +390,14 @@ Partial Public Class FRM_TunnelInstance
         '--TUNNEL INSTANCE MUST BE UPDATED ALREADY
         t.Rings.Clear()
         For i = 0 To D.Rows.Count - 1
-            If D.Rows(i).IsNewRow = False Then
+            If D.Rows(i).IsNewRow = False AndAlso COL_RING.Items.IndexOf(D(0, i).Value) >= 0 Then
                 'Extract from current DGV
                 Dim NewRingType As New TunnelRing2D
                 NewRingType.TUNNEL_RING_INDEX = COL_RING.Items.IndexOf(D(0, i).Value)
                 NewRingType.THETA_DEG_ROTATE = D(1, i).Value
                 NewRingType.JointMomentFactorZ = D(2, i).Value
                 ' This assumes COL_RING lists templates in the same order as Val.RINGTEMPLATES, as
-                ' UpdateRingCBX builds it. A name not in the list gives index -1, and indexing
-                ' with -1 fails.
+                ' UpdateRingCBX builds it. A row whose template is not in the list is not saved.
                 NewRingType.TUNNEL_RING_TEMPLATE_TAG = Val.RINGTEMPLATES(NewRingType.TUNNEL_RING_INDEX).TAG
                 '--ADD THE ITEM
                 t.Rings.Add(NewRingType)
@@ -429,7 +428,7 @@ Partial Public Class FRM_TunnelInstance
         For i = 0 To DGV_RINGS.Rows.Count - 1
             If DGV_RINGS.Rows(i).IsNewRow = False Then
                 Dim nx As Integer = COL_RING.Items.IndexOf(DGV_RINGS(0, i).Value)
-                CURRTAG.Add(Val.RINGTEMPLATES(nx).TAG)
+                If nx >= 0 Then CURRTAG.Add(Val.RINGTEMPLATES(nx).TAG) Else CURRTAG.Add("")
             End If
         Next
 
@@ -453,7 +452,7 @@ Partial Public Class FRM_TunnelInstance
                         '--the ring exists, find the tag
                         Dim nx As Integer = RAWTAGS.IndexOf(CURRTAG(i))
                         DGV_RINGS(0, i).Value = COL_RING.Items(nx)
-                    Else
+                    ElseIf CURRTAG(i) <> "" Then
                         'REMOVE THE ROW
                         DGV_RINGS.Rows.RemoveAt(i)
                     End If
@@ -472,8 +471,10 @@ Partial Public Class FRM_TunnelInstance
     End Sub
     Private Sub DGV_UserAddedRow(sender As Object, e As DataGridViewRowEventArgs) Handles DGV_RINGS.UserAddedRow
         ' e.Row is the placeholder row shown after the user's entry. The row the user just created
-        ' is the one above it. Its defaults are rotation 0 and joint moment factor 0.3.
+        ' is the one above it. Its defaults are the first template when one exists, rotation 0 and
+        ' joint moment factor 0.3.
         Dim nx As Integer = e.Row.Index - 1
+        If IsNothing(DGV_RINGS(0, nx).Value) AndAlso COL_RING.Items.Count > 0 Then DGV_RINGS(0, nx).Value = COL_RING.Items(0)
         DGV_RINGS(1, nx).Value = 0
         DGV_RINGS(2, nx).Value = 0.3
         DGV_RINGS(3, nx).Value = "Edit"
