@@ -100,7 +100,7 @@ Partial Public Class FRM_TunnelInstance
             D.Rows.Add()
             ' StageNumber is an index into COL_FIRE_STAGE.Items, so UpdateFireCBX must fill the
             ' items before this runs.
-            D(0, i).Value = COL_FIRE_STAGE.Items(L(i).StageNumber)
+            If L(i).StageNumber >= 0 Then D(0, i).Value = COL_FIRE_STAGE.Items(L(i).StageNumber)
             D(1, i).Value = L(i).IsActive
             D(2, i).Value = L(i).FireRatingMin
 
