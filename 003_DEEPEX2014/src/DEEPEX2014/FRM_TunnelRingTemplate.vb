@@ -439,8 +439,10 @@ Public Class FRM_TunnelRingTemplate
         Dim T As Double = val.RINGTEMPLATES(i).T
         If T <= 0 Then TXT_T.Focus() : Exit Sub
 
-        Dim ANGLE As Double = TXT_PrefferedAngle.Text
-        Dim L As Double = TXT_L.Text
+        Dim ANGLE As Double
+        Dim L As Double
+        If Not Double.TryParse(TXT_PrefferedAngle.Text, ANGLE) Then TXT_PrefferedAngle.Focus() : Exit Sub
+        If Not Double.TryParse(TXT_L.Text, L) Then TXT_L.Focus() : Exit Sub
 
 
         ' The length typed in the box is scaled by ConvLD for the generator; zero or negative is
@@ -466,7 +468,7 @@ Public Class FRM_TunnelRingTemplate
         Dim Rx1 As MOD_SegmentalLining.TunnelRingTemplate = MOD_SegmentalLining.SegmentalRingGenerator.GenerateStartRingRectWithOneKeyTwoCountersQuick(val.PANELS, D, T, L, Project3D.GeneralInfo)
         If Not Rx1 Is Nothing Then
             Rx1.TaperDirectionFromVertical = 0
-            Rx1.NAME = TXT_D.Text
+            Rx1.NAME = val.RINGTEMPLATES(i).NAME
             Rx1.MinOffsetDeg = TXT_MinRotation.Text
             Rx1.Length = L * Project3D.GeneralInfo.ConvDX
             Rx1.T = T
@@ -489,8 +491,10 @@ Public Class FRM_TunnelRingTemplate
         Dim T As Double = val.RINGTEMPLATES(i).T
         If T <= 0 Then TXT_T.Focus() : Exit Sub
 
-        Dim ANGLE As Double = TXT_PrefferedAngle.Text
-        Dim L As Double = TXT_L.Text
+        Dim ANGLE As Double
+        Dim L As Double
+        If Not Double.TryParse(TXT_PrefferedAngle.Text, ANGLE) Then TXT_PrefferedAngle.Focus() : Exit Sub
+        If Not Double.TryParse(TXT_L.Text, L) Then TXT_L.Focus() : Exit Sub
 
         L *= Project3D.GeneralInfo.ConvLD
         If L <= 0 Then L = -1
@@ -517,6 +521,7 @@ Public Class FRM_TunnelRingTemplate
 
 
             val.PANELS.AddRange(SEGS)
+            IndexLastPanel = SECS.Count - 1
         End If
 
         Dim MyOffA As Double = T
@@ -552,7 +557,7 @@ Public Class FRM_TunnelRingTemplate
             ' The horizontal-taper layout uses a direction of 90 from vertical; the vertical and
             ' rhomboidal layouts use 0.
             Rx1.TaperDirectionFromVertical = 90
-            Rx1.NAME = TXT_D.Text
+            Rx1.NAME = val.RINGTEMPLATES(i).NAME
             Rx1.MinOffsetDeg = TXT_MinRotation.Text
             Rx1.Length = L * Project3D.GeneralInfo.ConvDX
             Rx1.T = T
@@ -578,8 +583,10 @@ Public Class FRM_TunnelRingTemplate
         Dim T As Double = val.RINGTEMPLATES(i).T
         If T <= 0 Then TXT_T.Focus() : Exit Sub
 
-        Dim ANGLE As Double = TXT_PrefferedAngle.Text
-        Dim L As Double = TXT_L.Text
+        Dim ANGLE As Double
+        Dim L As Double
+        If Not Double.TryParse(TXT_PrefferedAngle.Text, ANGLE) Then TXT_PrefferedAngle.Focus() : Exit Sub
+        If Not Double.TryParse(TXT_L.Text, L) Then TXT_L.Focus() : Exit Sub
 
         L *= Project3D.GeneralInfo.ConvLD
         If L <= 0 Then L = -1
@@ -605,7 +612,7 @@ Public Class FRM_TunnelRingTemplate
         End If
 
         Dim Rx1 As MOD_SegmentalLining.TunnelRingTemplate = MOD_SegmentalLining.SegmentalRingGenerator.GenerateStartRingRectWithOneKeyTwoCountersWithVerticalTaperAndSections(val.PANELS, D, Project3D.GeneralInfo, T, "", "", "", MyOff, "", q, L)
-        Rx1.D = D
+        If Not Rx1 Is Nothing Then Rx1.D = D
         If val.PANELS.Count > IndexLastPanel + 1 Then
             For ii As Integer = IndexLastPanel + 1 To val.PANELS.Count - 1
                 SECS.Add(val.PANELS(ii).TAG)
@@ -616,7 +623,7 @@ Public Class FRM_TunnelRingTemplate
 
         If Not Rx1 Is Nothing Then
             Rx1.TaperDirectionFromVertical = 0
-            Rx1.NAME = TXT_D.Text
+            Rx1.NAME = val.RINGTEMPLATES(i).NAME
             Rx1.MinOffsetDeg = TXT_MinRotation.Text
             Rx1.Length = L * Project3D.GeneralInfo.ConvDX
             Rx1.T = T
@@ -641,8 +648,10 @@ Public Class FRM_TunnelRingTemplate
         Dim T As Double = val.RINGTEMPLATES(i).T
         If T <= 0 Then TXT_T.Focus() : Exit Sub
 
-        Dim ANGLE As Double = TXT_PrefferedAngle.Text
-        Dim L As Double = TXT_L.Text
+        Dim ANGLE As Double
+        Dim L As Double
+        If Not Double.TryParse(TXT_PrefferedAngle.Text, ANGLE) Then TXT_PrefferedAngle.Focus() : Exit Sub
+        If Not Double.TryParse(TXT_L.Text, L) Then TXT_L.Focus() : Exit Sub
 
         L *= Project3D.GeneralInfo.ConvLD
         If L <= 0 Then L = -1
@@ -685,7 +694,7 @@ Public Class FRM_TunnelRingTemplate
         End If
 
         Dim Rx1 As MOD_SegmentalLining.TunnelRingTemplate = MOD_SegmentalLining.SegmentalRingGenerator.GenerateStartRingRectWithRhombusVerticalTaperAndSections(val.PANELS, D, Project3D.GeneralInfo, T, "", MyOff, q, SegAng, L)
-        Rx1.D = D
+        If Not Rx1 Is Nothing Then Rx1.D = D
         If val.PANELS.Count > IndexLastPanel + 1 Then
             For ii As Integer = IndexLastPanel + 1 To val.PANELS.Count - 1
                 SECS.Add(val.PANELS(ii).TAG)
@@ -696,7 +705,7 @@ Public Class FRM_TunnelRingTemplate
 
         If Not Rx1 Is Nothing Then
             Rx1.TaperDirectionFromVertical = 0
-            Rx1.NAME = TXT_D.Text
+            Rx1.NAME = val.RINGTEMPLATES(i).NAME
             Rx1.MinOffsetDeg = TXT_MinRotation.Text
             Rx1.Length = L * Project3D.GeneralInfo.ConvDX
             Rx1.T = T
@@ -731,6 +740,7 @@ Public Class FRM_TunnelRingTemplate
     End Sub
 
     Private Sub UpdateRingDrawing(ByRef o As MOD_SegmentalLining.TunnelRingTemplate)
+        Dim oldGEN As Bitmap = bmpGEN
         bmpGEN = New Bitmap(PBX.Width, PBX.Height)
         Dim gfxGF As Graphics
         gfxGF = Graphics.FromImage(bmpGEN)
@@ -754,8 +764,10 @@ Public Class FRM_TunnelRingTemplate
         gfxGF.Clear(PBX.BackColor)
 
         MOD_DrawDeepEX2D.DrawDeepEX2D.DrawSegmentalLiningRing(gfxGF, MyGsection, 0, 0, Project3D.GeneralInfo, o, 0, val, 0, 0, val.JOINTS, val.PANELS)
+        gfxGF.Dispose()
 
         PBX.Image = bmpGEN
+        If oldGEN IsNot Nothing Then oldGEN.Dispose()
         PBX.Refresh()
 
 
@@ -763,6 +775,7 @@ Public Class FRM_TunnelRingTemplate
 
 
     Private Sub UpdateRingLayoutView(ByRef o As MOD_SegmentalLining.TunnelRingTemplate)
+        Dim oldPLAN As Bitmap = bmpPLAN
         bmpPLAN = New Bitmap(PBX_LAYOUT.Width, PBX_LAYOUT.Height)
         Dim gfxPL As Graphics
         gfxPL = Graphics.FromImage(bmpPLAN)
@@ -803,12 +816,15 @@ Public Class FRM_TunnelRingTemplate
         ix = xx
         iy = y
         ix = x
+        gfxPL.Dispose()
         PBX_LAYOUT.Image = bmpPLAN
+        If oldPLAN IsNot Nothing Then oldPLAN.Dispose()
         PBX_LAYOUT.Refresh()
 
     End Sub
 
     Private Sub UpdateRingTopView(ByRef o As MOD_SegmentalLining.TunnelRingTemplate)
+        Dim oldTOP As Bitmap = bmpTOP
         bmpTOP = New Bitmap(PBX_TOP_VIEW.Width, PBX_TOP_VIEW.Height)
         Dim gfxPL As Graphics
         gfxPL = Graphics.FromImage(bmpTOP)
@@ -843,7 +859,9 @@ Public Class FRM_TunnelRingTemplate
         ix = xx
         iy = y
         ix = x
+        gfxPL.Dispose()
         PBX_TOP_VIEW.Image = bmpTOP
+        If oldTOP IsNot Nothing Then oldTOP.Dispose()
         PBX_TOP_VIEW.Refresh()
 
     End Sub
@@ -855,7 +873,7 @@ Public Class FRM_TunnelRingTemplate
         If j < 0 Then Exit Sub
         If DGV.Rows(j).IsNewRow Then Exit Sub
         Try
-            val.PANELS.RemoveAt(j)
+            val.RINGTEMPLATES(i).SEGS.RemoveAt(j)
         Catch ex As Exception
 
         End Try
