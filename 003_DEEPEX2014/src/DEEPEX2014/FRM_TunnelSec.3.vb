@@ -11,6 +11,7 @@ Partial Public Class FRM_TunnelSec
         ' section.
         frm = New FRM_liningSections(Math.Max(0, CBX_OVALLiningWall.SelectedIndex))
         frm.ShowDialog()
+        frm.Dispose()
 
         ' The dialog may have changed the lining sections, so the combos are rebuilt afterwards.
         updateLiningSectionCombos()
@@ -22,6 +23,7 @@ Partial Public Class FRM_TunnelSec
         Dim frm As FRM_liningSections
         frm = New FRM_liningSections(Math.Max(0, CBX_OVALLiningBase.SelectedIndex))
         frm.ShowDialog()
+        frm.Dispose()
         updateLiningSectionCombos()
         NewComboboxUpdate()
     End Sub
@@ -113,10 +115,14 @@ Partial Public Class FRM_TunnelSec
             Me.Cadwindow.ControlableSegmentsIn = L(n).GenericSection.ControlableSegmentsIn
             L(n).GenericSection.CalculateScaleControlSegs(Me.Cadwindow.xc, Me.Cadwindow.yc, Me.Cadwindow.scale, DrawWindow.Width, DrawWindow.Height)
             Me.Cadwindow.Dimensions.Clear()
-            Me.Cadwindow.draw(DrawWindow, DrawWindow.CreateGraphics)
+            Using g As System.Drawing.Graphics = DrawWindow.CreateGraphics
+                Me.Cadwindow.draw(DrawWindow, g)
+            End Using
         Else
             ' A section that has not been generated yet leaves only a blank canvas.
-            DrawWindow.CreateGraphics.Clear(Me.DrawWindow.BackColor)
+            Using g As System.Drawing.Graphics = DrawWindow.CreateGraphics
+                g.Clear(Me.DrawWindow.BackColor)
+            End Using
         End If
 
     End Sub
@@ -188,10 +194,14 @@ Partial Public Class FRM_TunnelSec
             'draw radius
             Me.Cadwindow.Dimensions.Add(New CadDimension(0, 0, L(n).r, 0, "R=" & L(n).r & Project3D.GeneralInfo.UnitL))
 
-            Me.Cadwindow.draw(DrawWindow, DrawWindow.CreateGraphics)
+            Using g As System.Drawing.Graphics = DrawWindow.CreateGraphics
+                Me.Cadwindow.draw(DrawWindow, g)
+            End Using
 
         Else
-            DrawWindow.CreateGraphics.Clear(Me.DrawWindow.BackColor)
+            Using g As System.Drawing.Graphics = DrawWindow.CreateGraphics
+                g.Clear(Me.DrawWindow.BackColor)
+            End Using
         End If
     End Sub
 
@@ -256,6 +266,7 @@ Partial Public Class FRM_TunnelSec
             For i As Integer = 0 To nPoints
                 Dim xchoice As Double = xcenter + R * Math.Cos(Math.PI / 2 + angle - i / nPoints * (2 * angle))
                 Dim ychoice As Double = ycenter + R * Math.Sin(Math.PI / 2 + angle - i / nPoints * (2 * angle))
+                If rCirc <= 0 Then xchoice = -b / 2 + i / nPoints * b : ychoice = H
                 segment2.actualsegment.n.Add(New MeshNode(1, xchoice, ychoice, 0))
             Next
             'back to drawing the section
@@ -282,9 +293,13 @@ Partial Public Class FRM_TunnelSec
             Me.Cadwindow.Dimensions.Add(New CadDimension(1.03 * L(n).b / 2, -L(n).H + ydrift, 1.03 * L(n).b / 2, ydrift, "Hw=" & L(n).H & Project3D.GeneralInfo.UnitL))
             Me.Cadwindow.Dimensions.Add(New CadDimension(0, L(n).r + ydrift, 0, ydrift, "Hr=" & L(n).r & Project3D.GeneralInfo.UnitL))
 
-            Me.Cadwindow.draw(DrawWindow, DrawWindow.CreateGraphics)
+            Using g As System.Drawing.Graphics = DrawWindow.CreateGraphics
+                Me.Cadwindow.draw(DrawWindow, g)
+            End Using
         Else
-            DrawWindow.CreateGraphics.Clear(Me.DrawWindow.BackColor)
+            Using g As System.Drawing.Graphics = DrawWindow.CreateGraphics
+                g.Clear(Me.DrawWindow.BackColor)
+            End Using
         End If
     End Sub
 
@@ -329,9 +344,13 @@ Partial Public Class FRM_TunnelSec
             'draw base
             Me.Cadwindow.Dimensions.Add(New CadDimension(-L(n).b / 2, -1.03 * (L(n).H / 2), +L(n).b / 2, -1.03 * (L(n).H / 2), "B=" & L(n).b & Project3D.GeneralInfo.UnitL))
             Me.Cadwindow.Dimensions.Add(New CadDimension(1.03 * L(n).b / 2, -L(n).H / 2, 1.03 * L(n).b / 2, L(n).H / 2, "H=" & L(n).H & Project3D.GeneralInfo.UnitL))
-            Me.Cadwindow.draw(DrawWindow, DrawWindow.CreateGraphics)
+            Using g As System.Drawing.Graphics = DrawWindow.CreateGraphics
+                Me.Cadwindow.draw(DrawWindow, g)
+            End Using
         Else
-            DrawWindow.CreateGraphics.Clear(Me.DrawWindow.BackColor)
+            Using g As System.Drawing.Graphics = DrawWindow.CreateGraphics
+                g.Clear(Me.DrawWindow.BackColor)
+            End Using
         End If
     End Sub
 
@@ -366,9 +385,13 @@ Partial Public Class FRM_TunnelSec
             Me.Cadwindow.Dimensions.Add(New CadDimension(0, 0, L(n).rH, 0, "rH=" & L(n).rH & Project3D.GeneralInfo.UnitL))
             Me.Cadwindow.Dimensions.Add(New CadDimension(0, 0, 0, L(n).rV, "rV=" & L(n).rV & Project3D.GeneralInfo.UnitL))
 
-            Me.Cadwindow.draw(DrawWindow, DrawWindow.CreateGraphics)
+            Using g As System.Drawing.Graphics = DrawWindow.CreateGraphics
+                Me.Cadwindow.draw(DrawWindow, g)
+            End Using
         Else
-            DrawWindow.CreateGraphics.Clear(Me.DrawWindow.BackColor)
+            Using g As System.Drawing.Graphics = DrawWindow.CreateGraphics
+                g.Clear(Me.DrawWindow.BackColor)
+            End Using
         End If
     End Sub
 
