@@ -146,6 +146,7 @@ Partial Public Class FRM_TunnelSec
             Dim SelectedTagItem As Integer = Math.Max(0, DGV_USER_SECTION.Items.IndexOf(DGV_linings.Rows(e.RowIndex).Cells(1).Value))
             Dim edittagdef = New FRM_liningSections(SelectedTagItem)
             edittagdef.ShowDialog()
+            edittagdef.Dispose()
             ' The dialog can change the lining section list, so the combos are refreshed after it
             ' closes.
             updateLiningSectionCombos()
@@ -222,7 +223,7 @@ Partial Public Class FRM_TunnelSec
 
     Friend Sub UpdateOvalAnalysisSection(ByRef o As MOD_Tunnels.TunnelSection)
 
-        If o.rH > 0.0 And o.rV Then
+        If o.rH > 0.0 And o.rV > 0.0 Then
             Dim newcontrolsect As New List(Of controlSegment)
             Dim cseg As New controlSegment
             Dim NP As Integer = 50
@@ -295,6 +296,7 @@ Partial Public Class FRM_TunnelSec
             For segs As Integer = 0 To NPOINTS
                 Dim xi As Double = xc + rc * Math.Cos(((Math.PI / 2) - ang) + (segs / NPOINTS * (2 * ang)))
                 Dim yi As Double = yc + rc * Math.Sin(((Math.PI / 2) - ang) + (segs / NPOINTS * (2 * ang)))
+                If r = 0 Then xi = b / 2 - segs / NPOINTS * b : yi = hmax
                 cseg.actualsegment.n.Add(New MeshNode(segs + 3, xi, yi, 0))
             Next
             cseg.actualsegment.n.Add(New MeshNode(0, -o.b / 2, 0, 0))
@@ -322,6 +324,7 @@ Partial Public Class FRM_TunnelSec
             For segs As Integer = 1 To NPOINTS - 1
                 Dim xi As Double = xc + rc * Math.Cos(((Math.PI / 2) - ang) + (segs / NPOINTS * (2 * ang)))
                 Dim yi As Double = yc + rc * Math.Sin(((Math.PI / 2) - ang) + (segs / NPOINTS * (2 * ang)))
+                If r = 0 Then xi = b / 2 - segs / NPOINTS * b : yi = hmax
                 newMeshPoly.n.Add(New MeshNode(2 + segs, xi, yi, 0))
             Next
 
