@@ -40,6 +40,7 @@ Public Class FRM_UserDefined_Forecast
             ' The handler for index 1 moves the wall selection back to 0 and rebuilds the stage
             ' lists.
             CBX_USER_DEFINED.SelectedIndex = 1
+            LST_Walls.SelectedIndex = Project3D.ForecastOptions.User_SelectedWall
         Else
             CBX_USER_DEFINED.SelectedIndex = 0
 
@@ -53,8 +54,8 @@ Public Class FRM_UserDefined_Forecast
 
         Project3D.ForecastOptions.User_SelectedWall = LST_Walls.SelectedIndex
 
-        ' The project setting gets the stage key, while getInputs leaves the combo position in
-        ' User_Stage_Input, so the two differ whenever an unmeasured stage comes first.
+        ' The project setting gets the stage key, the same value getInputs stores in
+        ' User_Stage_Input.
         Project3D.ForecastOptions.User_Stage_Input = CInt(select_measurement(CBX_Input_Stage.SelectedIndex))
         ' CBX_Pred_Stage lists every stage from 0, so its index is already the stage key.
         Project3D.ForecastOptions.User_Stage_Prediction = CBX_Pred_Stage.SelectedIndex
@@ -186,7 +187,7 @@ Public Class FRM_UserDefined_Forecast
 
         User_SelectedWall = LST_Walls.SelectedIndex
         option_Algorithm = CBX_Forecast_Algorithm.SelectedIndex
-        User_Stage_Input = CBX_Input_Stage.SelectedIndex
+        User_Stage_Input = CInt(select_measurement(CBX_Input_Stage.SelectedIndex))
         User_Stage_Prediction = CBX_Pred_Stage.SelectedIndex
         option_PythonAlgorithm = CBX_Python_Algorithm.SelectedIndex
         Select Case CBX_USER_DEFINED.SelectedIndex
@@ -197,6 +198,7 @@ Public Class FRM_UserDefined_Forecast
         End Select
         GotInputs = True
         Use_Fitted_Values = CheckBox1.Checked
+        Checkpredict = CheckBox2.Checked
         SetforecastOptions()
     End Sub
 
@@ -235,8 +237,7 @@ Public Class FRM_UserDefined_Forecast
             BTN_Ok.Enabled = True
         End If
         If CBX_Forecast_Algorithm.SelectedIndex = 1 Then
-            fill_CBX(CBX_Train_X)
-            fill_CBX(CBX_Train_Y)
+            ChangeToMeasurementsAlgorithm()
         End If
     End Sub
 
