@@ -55,6 +55,10 @@ Partial Public Class FRM_UserLoadComb
             For Each p In PileR
                 SC.PileR.Add(p.Clone())
             Next
+            SC.PileR_AASHTO.Clear()
+            For Each p2 In PileRAASHTO
+                SC.PileR_AASHTO.Add(p2.Clone())
+            Next
 
         End If
     End Sub
@@ -114,7 +118,7 @@ Partial Public Class FRM_UserLoadComb
     End Sub
 
     Private Sub CHK_FS_Toe_Length_CheckedChanged(sender As Object, e As EventArgs) Handles CHK_FS_Toe_Length.CheckedChanged
-        PAN_TOE_FS_Length.Visible = CHK_FS_Toe.Checked
+        PAN_TOE_FS_Length.Visible = CHK_FS_Toe_Length.Checked
     End Sub
     Private Sub CHK_FS_Toe_Rotation_CheckedChanged(sender As Object, e As EventArgs) Handles CHK_FS_Toe_Rotation.CheckedChanged
         PAN_FS_Toe_Rotation.Visible = CHK_FS_Toe_Rotation.Checked
@@ -165,7 +169,7 @@ Partial Public Class FRM_UserLoadComb
     End Sub
 
     Private Sub CHK_UseSoilReinf_FS_GEO_CheckedChanged(sender As Object, e As EventArgs) Handles CHK_UseSoilReinf_FS_GEO.CheckedChanged
-        PAN_SOIL_REINF_GEO.Visible = CHK_UseSoilReinf_FS.Checked
+        PAN_SOIL_REINF_GEO.Visible = CHK_UseSoilReinf_FS_GEO.Checked
     End Sub
 
     Private Sub BTNOk_Click(sender As Object, e As EventArgs) Handles BTNOk.Click
