@@ -68,33 +68,33 @@ Namespace DEEPEX2014
             s.HasFSslopeRequirements = CHK_HasFSslopeRequirements.Checked
             s.FS_SlopeMinRequired_0General = CDbl(TXT_FS_SlopeMinRequired_0General.Text)
             s.FS_SlopeMinRequired_1Excavate = CDbl(TXT_FS_SlopeMinRequired_1Excavate.Text)
-            TXT_FS_SlopeMinRequired_2Temporary.Text = s.FS_SlopeMinRequired_2Temporary
-            TXT_FS_SlopeMinRequired_3Permanent.Text = s.FS_SlopeMinRequired_3Permanent
-            TXT_FS_SlopeMinRequired_4ExtremeEQK.Text = s.FS_SlopeMinRequired_4ExtremeEQK
-            TXT_FS_SlopeMinRequired_5ExtremeWater.Text = s.FS_SlopeMinRequired_5ExtremeWater
+            s.FS_SlopeMinRequired_2Temporary = CDbl(TXT_FS_SlopeMinRequired_2Temporary.Text)
+            s.FS_SlopeMinRequired_3Permanent = CDbl(TXT_FS_SlopeMinRequired_3Permanent.Text)
+            s.FS_SlopeMinRequired_4ExtremeEQK = CDbl(TXT_FS_SlopeMinRequired_4ExtremeEQK.Text)
+            s.FS_SlopeMinRequired_5ExtremeWater = CDbl(TXT_FS_SlopeMinRequired_5ExtremeWater.Text)
             '-----------------------------------------------
             'slope reinfFS
 
-            CHK_UseSoilReinf_FS.Checked = s.UseSoilReinf_FS
-            TXT_FS_SteelStrip_Static.Text = s.FS_SteelStrip_Static
-            TXT_FS_SteelStrip_Eq.Text = s.FS_SteelStrip_Eq
-            TXT_FS_SteelGrid_Static.Text = s.FS_SteelGrid_Static
-            TXT_FS_SteelGrid_EQ.Text = s.FS_SteelGrid_Eq
-            TXT_FS_Geosynthetics_Static.Text = s.FS_Geosynthetics_Static
-            TXT_FS_Geosynthetics_EQ.Text = s.FS_Geosynthetics_Eq
-            TXT_FS_SoilReinforcementGeo.Text = s.FS_SoilReinforcementGeo
-            TXT_FS_SoilReinforcementGeo_EQ.Text = s.FS_SoilReinforcementGeo_EQ
-            CHK_DivideRatEnd.Checked = s.DivideRatEnd
+            s.UseSoilReinf_FS = CHK_UseSoilReinf_FS.Checked
+            s.FS_SteelStrip_Static = CDbl(TXT_FS_SteelStrip_Static.Text)
+            s.FS_SteelStrip_Eq = CDbl(TXT_FS_SteelStrip_Eq.Text)
+            s.FS_SteelGrid_Static = CDbl(TXT_FS_SteelGrid_Static.Text)
+            s.FS_SteelGrid_Eq = CDbl(TXT_FS_SteelGrid_EQ.Text)
+            s.FS_Geosynthetics_Static = CDbl(TXT_FS_Geosynthetics_Static.Text)
+            s.FS_Geosynthetics_Eq = CDbl(TXT_FS_Geosynthetics_EQ.Text)
+            s.FS_SoilReinforcementGeo = CDbl(TXT_FS_SoilReinforcementGeo.Text)
+            s.FS_SoilReinforcementGeo_EQ = CDbl(TXT_FS_SoilReinforcementGeo_EQ.Text)
+            s.DivideRatEnd = CHK_DivideRatEnd.Checked
             '*******************************************************
-            CHK_UseFS_STR_SoinNailFacing.Checked = s.UseFS_STR_SoinNailFacing
-            TXT_FS_STR_SoilNailFacing.Text = s.FS_STR_SoilNailFacing
-            TXT_FS_STR_SoilNailFacingPermanent.Text = s.FS_STR_SoilNailFacingPermanent
+            s.UseFS_STR_SoinNailFacing = CHK_UseFS_STR_SoinNailFacing.Checked
+            s.FS_STR_SoilNailFacing = CDbl(TXT_FS_STR_SoilNailFacing.Text)
+            s.FS_STR_SoilNailFacingPermanent = CDbl(TXT_FS_STR_SoilNailFacingPermanent.Text)
             '===========================
-            CHK_DoNotUseNetWaterMethod.Checked = s.DoNotUseNetWaterMethod
+            s.DoNotUseNetWaterMethod = CHK_DoNotUseNetWaterMethod.Checked
             'slopeweb
-            CHK_UseSlopeFactorForTiebackShear.Checked = s.UseSlopeFactorForTiebackShear
-            CHK_IgnoreNormalTiebackAtWall.Checked = s.IgnoreNormalTiebackAtWall
-            TXT_SlopeFactorForTiebackShear.Text = s.SlopeFactorForTiebackShear
+            s.UseSlopeFactorForTiebackShear = CHK_UseSlopeFactorForTiebackShear.Checked
+            s.IgnoreNormalTiebackAtWall = CHK_IgnoreNormalTiebackAtWall.Checked
+            s.SlopeFactorForTiebackShear = CDbl(TXT_SlopeFactorForTiebackShear.Text)
             'slopeweb
             CHK_HasFSrecommendations.Checked = s.HasFSrecommendations
             GetFSrequirements(s.FSrecommend)
@@ -104,11 +104,11 @@ Namespace DEEPEX2014
             GetDGVAASHTOTYPE(BS6349, DGV_BS6349, s)
             GetDGVAASHTOTYPE(OtherLoads1, DGV_OTHER, s)
             '===================================================================================
-            CHK_UseExtendedAASHTOdefinitions.Checked = s.UseExtendedAASHTOdefinitions
-            CHK_HasExtendedBS_6349_definitions.Checked = s.HasExtendedBS_6349_definitions
-            CHK_UseActiveFactorBelowExcavation.Checked = s.UseActiveFactorBelowExcavation
-            CHK_HasAdditionalPHIforNonRedundantPiles.Checked = s.HasAdditionalPHIforNonRedundantPiles
-            TXT_PHI_NON_REDUNDANT_PILES.Text = s.PHI_NON_REDUNDANT_PILES
+            s.UseExtendedAASHTOdefinitions = CHK_UseExtendedAASHTOdefinitions.Checked
+            s.HasExtendedBS_6349_definitions = CHK_HasExtendedBS_6349_definitions.Checked
+            s.UseActiveFactorBelowExcavation = CHK_UseActiveFactorBelowExcavation.Checked
+            s.HasAdditionalPHIforNonRedundantPiles = CHK_HasAdditionalPHIforNonRedundantPiles.Checked
+            s.PHI_NON_REDUNDANT_PILES = CDbl(TXT_PHI_NON_REDUNDANT_PILES.Text)
             '===================================================================================
             s.HasAccidentalEC7 = CHK_HasAccidentalEC7.Checked
             ' These boxes are parsed even when PAN_ACCIDENTALEC7 is hidden, so hidden text must
