@@ -60,16 +60,18 @@ Public Class FRM_UtilityDamageClassification
             Exit Sub
         End If
         Try
-            ' Any error while filling the profile is swallowed and the settings group keeps its
-            ' previous enabled state.
+            ' Any error while filling the profile is swallowed and the settings group is disabled
+            ' so the partly filled grid is not written back.
             UpdateProfileSet(obj.PROFS(LST.SelectedIndex))
             GRB_SET.Enabled = True
         Catch ex As Exception
+            GRB_SET.Enabled = False
         End Try
     End Sub
     Private Sub UpdateProfileSet(ByRef o As UtilityDamageProfile)
         WriteTextBox(o.DiamLim, TXT_Diam, 0.0, False)
 
+        DGV.Rows.Clear()
         If o.Sets.Count = 0 Then Exit Sub
 
         ' The checkboxes take their state from the first category only; GetDGV later writes that
@@ -83,7 +85,6 @@ Public Class FRM_UtilityDamageClassification
         CHK_Settlement.Checked = P.SettlementLimits.IsActive
         CHK_TensileStrains.Checked = P.TensileStrainLimits.IsActive
 
-        DGV.Rows.Clear()
         For Each PS As UtilityDamageProfileSet In o.Sets
 
             AddDGVRow(PS, DGV)
@@ -120,6 +121,7 @@ Public Class FRM_UtilityDamageClassification
         If J >= 0 Then
             ' The new category starts as a copy of the last one with CAT one higher.
             Dim Pv As UtilityDamageProfileSet = obj.PROFS(I).Sets(J).Clone
+            If Pv.CAT >= COL_CAT.Items.Count Then Exit Sub
             PS = Pv.Clone
             PS.CAT = Pv.CAT + 1
             PS.IncreasePercentOfOtherSet(obj.PROFS(I).Sets(0), 0.5)
@@ -195,7 +197,16 @@ Public Class FRM_UtilityDamageClassification
     Private Sub DGV_Validated(sender As Object, e As EventArgs) Handles DGV.Validated, DGV.LostFocus
         Dim I As Integer = LST.SelectedIndex
         If I < 0 Then Exit Sub
+        If Not GRB_SET.Enabled Then Exit Sub
         GetDGV(obj.PROFS(I), DGV)
+    End Sub
+
+    Private Sub DGV_CellValidating(sender As Object, e As DataGridViewCellValidatingEventArgs) Handles DGV.CellValidating
+        ' Columns from 2 on hold numeric limits.
+        If e.ColumnIndex < 2 OrElse e.RowIndex < 0 Then Exit Sub
+        If DGV.Rows(e.RowIndex).IsNewRow Then Exit Sub
+        Dim V As Double
+        If Not Double.TryParse(Convert.ToString(e.FormattedValue), V) Then e.Cancel = True
     End Sub
 
     ''' <summary>
@@ -370,6 +381,14 @@ Public Class FRM_UtilityDamageClassification
             U = "rad."
         End If
         COL_JointRot.HeaderText = "Joint rotation (" & U & ")"
+        For R As Integer = 0 To DGV.Rows.Count - 1
+            If DGV.Rows(R).IsNewRow Then Continue For
+            If CHK_DEG.Checked = True Then
+                DGV(5, R).Value = Math.Round(Mod_Math.DEG(CDbl(DGV(5, R).Value)), 4)
+            Else
+                DGV(5, R).Value = Mod_Math.RAD(CDbl(DGV(5, R).Value))
+            End If
+        Next
     End Sub
 
 End Class
