@@ -58,10 +58,11 @@ Public Class FRM_UtilitySections
     Private Sub UpdateFRM(ByRef o As MOD_UtilitySection.UtilitySection)
         Me.CBX_Pipe.Text = o.BM.Name
         Me.CBX_TYPE.SelectedIndex = o.TYPE
+        Me.PAN_HDPE.Visible = (o.TYPE = 1)
 
         Dim tagname As String = o.MATERIAL_NAME
         Dim ind As Integer = hdpeTAG.IndexOf(tagname)
-        ind += 1
+        If ind < 0 Then ind = 0
         Me.CBX_HDPE_MAT.SelectedIndex = ind
     End Sub
     Private Sub BTNOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTNOk.Click
