@@ -247,7 +247,7 @@ Inherits System.Windows.Forms.Form
     Private Sub RB_MSE_CheckedChanged(sender As Object, e As EventArgs) Handles RB_MSE_Opts.CheckedChanged
 
         ' This runs on both check and uncheck, so the ground level is refilled either way.
-        RB_MSE_Opts.Location = GRB_Segmented.Location
+        GRB_MSE_OPTS_PRECAST.Location = GRB_Segmented.Location
         GRB_MSE_OPTS_PRECAST.Visible = RB_MSE_Opts.Checked
 
         ' The combo index starts at 0 while borings are read from index 1, hence the +1.
@@ -273,7 +273,7 @@ Inherits System.Windows.Forms.Form
             ' + binds tighter than &, so with three walls the copy is named "Quaywall & 4".
             x.Name = "Quaywall & " & P3.RT_WallSections.Count + 1
             P3.RT_WallSections.Add(x)
-            iPA = iPA + 1
+            iPA = P3.RT_WallSections.Count - 1
 
         End If
 
@@ -364,7 +364,6 @@ Inherits System.Windows.Forms.Form
                             P3.RT_WallSections(iPA).Th = 1.5
                         End If
 
-                        If Tstem > 0.0 Then P3.RT_WallSections(iPA).Ts = Tstem
                         ' Tbase replaces the unit default before Xs and Ys are derived from Tt, so
                         ' both follow it.
                         If Tbase > 0.0 Then
@@ -379,6 +378,7 @@ Inherits System.Windows.Forms.Form
                         P3.RT_WallSections(iPA).UseToe = True
                         P3.RT_WallSections(iPA).UseHeel = True
                         P3.RT_WallSections(iPA).Ts = Math.Round(P3.RT_WallSections(iPA).B - 2 * P3.RT_WallSections(iPA).Xs, 3)
+                        If Tstem > 0.0 Then P3.RT_WallSections(iPA).Ts = Tstem
 
                     ' These types change no geometry, but the path and reinforcement below still
                     ' run.
