@@ -126,15 +126,16 @@ Partial Public Class FRM_Wizard
                 wsIndex = P3.WallSections.GetUpperBound(0)
 
                 Dim frmWall As New FRM_Wall(False, wsIndex, False, True)
+                frmWall.Dispose()
                 FRM.CBX_WallSections.Items.Add(P3.WallSections(wsIndex).Name)
                 FRM.CBX_WallSections.SelectedIndex = FRM.CBX_WallSections.Items.Count - 1
                 WI = wsIndex
             End If
 skip1:
         End If
-        ' A wsIndex of -1 maps to section 0 for the width used below. The chosen section WI is
-        ' assigned only after the first reinforcement group.
-        DS.Staging(0).MyWall.MyWallIndex = Math.Max(wsIndex, 0)
+        ' The chosen section WI gives the width used below. Its tag is assigned only after the
+        ' first reinforcement group.
+        DS.Staging(0).MyWall.MyWallIndex = WI
 
         ' The first panel is sunk Lrein below the initial ground, so its bottom (Top - L) equals
         ' y1Soil. Example: 10 + 1.5 - 0.6 gives top 10.9 and bottom 9.4.
