@@ -243,8 +243,8 @@ Partial Public Class FRM_WaleSections
         Dim n As Integer
 
         n = Me.LST_Wales.SelectedIndex
-        ' Setting TXT_Afix.Text from the Bf or D handlers does not raise this event, so Fmax and
-        ' Fall are recomputed only when this box itself is validated.
+        ' Setting TXT_Afix.Text from the Bf or D handlers does not raise this event, so those
+        ' handlers recompute Fmax and Fall themselves for Type 0.
         WS(n).SL.A = sender.Text
         Try
             ' Math.Round rounds to the nearest even value at a midpoint. For example, Fc = 4 and A
@@ -323,6 +323,8 @@ Partial Public Class FRM_WaleSections
         If WS(n).SL.Type = 0 Then
             WS(n).SL.A = WS(n).SL.Bf * WS(n).SL.H
             WS(n).SL.Ixx = WS(n).SL.Bf * (WS(n).SL.H) ^ 3 / 12
+            WS(n).SL.Fmax = Math.Round(0.85 * WS(n).SL.Fc * WS(n).SL.A)
+            WS(n).SL.Fall = Math.Round(0.5 * WS(n).SL.Fc * WS(n).SL.A)
             ' The derived values are written back to the boxes so the display matches SL. Setting
             ' Text does not run their Validating or Validated handlers.
             TXT_Afix.Text = WS(n).SL.A
@@ -408,6 +410,8 @@ Partial Public Class FRM_WaleSections
         If WS(n).SL.Type = 0 Then
             WS(n).SL.A = WS(n).SL.Bf * WS(n).SL.H
             WS(n).SL.Ixx = WS(n).SL.Bf * (WS(n).SL.H) ^ 3 / 12
+            WS(n).SL.Fmax = Math.Round(0.85 * WS(n).SL.Fc * WS(n).SL.A)
+            WS(n).SL.Fall = Math.Round(0.5 * WS(n).SL.Fc * WS(n).SL.A)
             TXT_Afix.Text = WS(n).SL.A
             TXT_Ixx.Text = WS(n).SL.Ixx
 
