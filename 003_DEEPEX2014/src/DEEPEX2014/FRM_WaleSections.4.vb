@@ -207,9 +207,9 @@ Partial Public Class FRM_WaleSections
         Invalidate()
     End Sub
     Private Sub CBX_fyRebar_SelectedIndexChanged(sender As Object, e As System.EventArgs) Handles CBX_fyRebar.SelectedIndexChanged
-        Dim j As Integer = 0
-        Dim i As Integer = CBX_Fc.SelectedIndex
-        If i >= 0 Then
+        Dim j As Integer = LST_Wales.SelectedIndex
+        Dim i As Integer = CBX_fyRebar.SelectedIndex
+        If i >= 0 And j >= 0 Then
             WS(j).SL.Fy = sender.Text()
             WS(j).FyRebar = WS(j).SL.Fy
         End If
@@ -356,7 +356,7 @@ Partial Public Class FRM_WaleSections
         j = LST_Wales.SelectedIndex
         Try
             For i = 0 To LST_Wales.Items.Count - 1
-                If StrComp(myval, mystr, CompareMethod.Text) = 0 Then Throw New Exception("This section name already exists. Enter another name.")
+                If StrComp(myval, LST_Wales.Items(i), CompareMethod.Text) = 0 And i <> j Then Throw New Exception("This section name already exists. Enter another name.")
             Next
 
             ' Replaces the list text in place, which keeps LST_Wales and WS aligned by index.
