@@ -194,6 +194,7 @@ Public Class FRM_WaleSupport
     Private Sub LST_Wales_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LST_Wales.SelectedIndexChanged
         ' Switching supports reloads every field from WS. Unvalidated text in the previous
         ' support's boxes is not saved.
+        If LST_Wales.SelectedIndex < 0 Then Exit Sub
         UpdateMyForm(WS(LST_Wales.SelectedIndex))
     End Sub
 
@@ -283,8 +284,8 @@ L0:
         Dim I As Integer = LST_Wales.SelectedIndex
         Try
             For n As Integer = 0 To LST_Wales.Items.Count - 1
-                Dim str As String
-                If (0 = StrComp(s, str, CompareMethod.Text)) Then
+                Dim str As String = CType(LST_Wales.Items(n), String)
+                If (0 = StrComp(s, str, CompareMethod.Text) And n <> I) Then
                     Throw New System.Exception("Wale support name already exists." & _
                     " Enter another name.")
                 End If
@@ -580,6 +581,8 @@ L0:
                 WaleSectionsChangedB = True
                 ' Update Wale Supports
                 For I As Integer = 0 To WS.Count - 1
+                    ' Supports on hydraulic walers index another list and are left as they are.
+                    If WS(I).UseHydraulicWalers = True Then GoTo noUpdate
                     ' w.LST(K) holds the old index of the section now at position K, so each
                     ' support follows its section to its new position. For example, with old
                     ' sections A, B, C and B deleted, LST = {0, 2}: index 2 becomes 1.
@@ -644,7 +647,7 @@ noUpdate:
         ' Indices do not carry over between the hydraulic list and the wale section list, so
         ' switching lists resets the support to the first entry.
         WS(n).SectionIndex = 0
-        CBX_Section.SelectedIndex = 0
+        If CBX_Section.Items.Count > 0 Then CBX_Section.SelectedIndex = 0
         IsUpdating = False
     End Sub
 
