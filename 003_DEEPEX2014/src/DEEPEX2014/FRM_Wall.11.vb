@@ -66,6 +66,12 @@ Partial Public Class FRM_Wall
                     P3)
         Catch ex As Exception
 
+        Finally
+            g0.Dispose()
+            axPen.Dispose()
+            GridFont.Dispose()
+            LabelFont.Dispose()
+            TitleFont.Dispose()
         End Try
     End Sub
 
@@ -367,6 +373,7 @@ Partial Public Class FRM_Wall
     Private Sub CBX_ConcLag_ChangedIndex(sender As Object, e As EventArgs) Handles CBX_ConcLag.SelectedValueChanged
         Dim j As Integer
         Try
+            If CBX_ConcLag.SelectedIndex < 0 Then Exit Sub
             j = CBX_ConcLag.SelectedIndex
             MyW1(LST.SelectedIndex).LagIndex_Conc = j
             RTXT_ConcLag_T.Text = P3.ConcreteLaggingSections(j).MySlab.H
