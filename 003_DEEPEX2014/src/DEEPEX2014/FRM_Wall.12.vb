@@ -266,6 +266,7 @@ Partial Public Class FRM_Wall
                         DGV_MultipleReinforcement.Item(WALL_TYPE_SecantPile_UnreinforcedConcrete, nRow).Value = 0
                         DGV_MultipleReinforcement.Item(9, nRow).Value = 0
                     Else
+                        MyW1(nSel).Diaphragm(nRow).Rv.Ast = cellValue
                         DGV_MultipleReinforcement.Item(9, nRow).Value = 1
                     End If
                 Case 12
@@ -297,6 +298,7 @@ Partial Public Class FRM_Wall
     ''' </summary>
     Private Sub DGR_MultiR_Validated(sender As Object, e As EventArgs) Handles DGV_MultipleReinforcement.Validated
         nLST = LST.SelectedIndex
+        nLST = Math.Max(nLST, 0)
         TXT_AsBot.Text = MyW1(nLST).Diaphragm(0).RSbot(0).Ast
         TXT_AsTop.Text = MyW1(nLST).Diaphragm(0).RStop(0).Ast
 
