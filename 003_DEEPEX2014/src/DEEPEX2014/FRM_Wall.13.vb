@@ -178,14 +178,14 @@ L0:
     End Sub
 
 
-    Private Sub CBX_CMB_Section_SelectionChangedCommitted(sender As Object, e As EventArgs) Handles CBX_CMB_Section.SelectedIndexChanged
+    Private Sub CBX_CMB_Section_SelectionChangedCommitted(sender As Object, e As EventArgs) Handles CBX_CMB_Section.SelectionChangeCommitted
         On Error GoTo L0
         Dim iL As Integer, i As Integer
         iL = LST.SelectedIndex
         i = CBX_CMB_Section.SelectedIndex
         ' SelectedIndex is -1 when the combo is cleared, and then nothing is loaded.
         If i < 0 Then Exit Sub
-        Dim ItemName As String = CBX_CMB_Section.Text
+        Dim ItemName As String = CBX_CMB_Section.GetItemText(CBX_CMB_Section.SelectedItem)
         Dim ManufactName As String = CBX_COMB_MAN.Text.ToUpper()
         ' The form is refreshed only when the load returns nonzero. On 0 the wall and the form
         ' stay as they were.
@@ -354,7 +354,7 @@ L0:
     ''' One handler checks all these boxes. Cancelling keeps focus in the box and shows the message,
     ''' and each Validated handler clears it again.
     ''' </summary>
-    Private Sub TXT_CMB_V_Validating(sender As Object, e As CancelEventArgs) Handles TXT_CMB_v.Validating, TXT_CMB_vB.Validating, TXT_CMB_vB2.Validating, TXT_CMB_vB3.Validating, TXT_CMB_V1.Validating, TXT_CMB_V2.Validating, TXT_CMV_V3.Validating, TXT_CMB_A.Validating, TXT_CMB_Ixx.Validating, TXT_CMB_Sxx1.Validating, TXT_CMB_Sxx2.Validating, TXT_CMB_Sxx.Validating
+    Private Sub TXT_CMB_V_Validating(sender As Object, e As CancelEventArgs) Handles TXT_CMB_v.Validating, TXT_CMB_vB.Validating, TXT_CMB_vB1.Validating, TXT_CMB_vB2.Validating, TXT_CMB_vB3.Validating, TXT_CMB_V1.Validating, TXT_CMB_V2.Validating, TXT_CMV_V3.Validating, TXT_CMB_A.Validating, TXT_CMB_Ixx.Validating, TXT_CMB_Sxx1.Validating, TXT_CMB_Sxx2.Validating, TXT_CMB_Sxx.Validating
         Try
             ValidatePositiveNumber(sender.text)
         Catch ex As Exception
@@ -382,8 +382,11 @@ L0:
         If res = Windows.Forms.DialogResult.OK Then
             Dim a As Integer = 189
 
-            On Error Resume Next
-            MyW1(i).WriteToFile(FSel.FileName, MOD_3D_Project.Project3D.GeneralInfo.UnitSystem)
+            Try
+                MyW1(i).WriteToFile(FSel.FileName, MOD_3D_Project.Project3D.GeneralInfo.UnitSystem)
+            Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.OkOnly, MyProgName & ":  Error")
+            End Try
         End If
     End Sub
     Private Sub tplLoad_Click(sender As Object, e As EventArgs) Handles BTN_DataBase.Click
@@ -413,7 +416,7 @@ L0:
                 MyW1(i) = New Wall
                 ' The file's wall is copied into a new Wall rather than stored directly.
                 CopyWallSection(NewW, MyW1(i), True, True, True)
-                NewW.Tag = Project3D.SetNextWallSectionTag()
+                MyW1(i).Tag = Project3D.SetNextWallSectionTag()
 
 
                 LST.Items.Add(MyW1(i).Name)
