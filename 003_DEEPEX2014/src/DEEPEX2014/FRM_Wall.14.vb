@@ -108,7 +108,7 @@ Partial Public Class FRM_Wall
         Dim sh = LST.SelectedIndex
         Try
             ' If the text is not an integer, CInt throws and the stored count stays as it was.
-            MyW1(sh).Secant_NemptyPiles = CInt(CBX_Secant_EmptyPiles.Text)
+            MyW1(sh).Secant_NemptyPiles = CInt(CBX_Secant_EmptyPiles.GetItemText(CBX_Secant_EmptyPiles.SelectedItem))
         Catch ex As Exception
         End Try
     End Sub
@@ -168,6 +168,7 @@ Partial Public Class FRM_Wall
                     CBX_SteelMat.SelectedIndex = nMAT
                 Case 1
                     UpdateMaterialList(CBX_ConcMat, P3.Concrete)
+                    nMAT = Math.Min(nMAT, P3.Concrete.GetUpperBound(0))
                     CBX_ConcMat.SelectedIndex = nMAT
                     UpdateMaterialList(CBX_UnreinforcedPiles, P3.Concrete)
                     ' UpdateMaterialList rebuilds the items, so the placeholder has to be inserted
