@@ -93,7 +93,7 @@ Partial Public Class FRM_Wall
                 End If
 
             Catch ex As Exception
-
+                MsgBox(ex.Message)
             End Try
 
         End If
@@ -113,7 +113,7 @@ Partial Public Class FRM_Wall
         WriteTextBox(MyST.Zxx, TXT_ZxxSheet, 0, True)
 
         Dim TMPText As String
-        TMPText = "MANUFACTURER: " & MyST.Manufacturer & ", " & MyST.Country & MyST.Country & ", SHAPE: " & MyST.Shape & vbCrLf
+        TMPText = "MANUFACTURER: " & MyST.Manufacturer & ", " & MyST.Country & ", SHAPE: " & MyST.Shape & vbCrLf
         TMPText = TMPText & "HOT/COLD ROLLED: " & MyST.HotRolled
 
         TXT_SheetInfo.Text = TMPText
@@ -148,7 +148,7 @@ Partial Public Class FRM_Wall
         TXT_BSheetBase_alpha.Text = MyST.MyBaseSheet.Alpha
 
         Dim TMPText As String
-        TMPText = "MANUFACTURER: " & MyST.MyBaseSheet.Manufacturer & ", " & MyST.MyBaseSheet.Country & MyST.MyBaseSheet.Country & ", SHAPE: " & MyST.MyBaseSheet.Shape & vbCrLf
+        TMPText = "MANUFACTURER: " & MyST.MyBaseSheet.Manufacturer & ", " & MyST.MyBaseSheet.Country & ", SHAPE: " & MyST.MyBaseSheet.Shape & vbCrLf
         TMPText = TMPText & "HOT/COLD ROLLED: " & MyST.MyBaseSheet.HotRolled
 
         Label134.Text = TMPText
@@ -203,6 +203,7 @@ Partial Public Class FRM_Wall
 
                 Case TXT_BSheetBase_tf.Name : MyW1(I).MyBoxSheet.MyBaseSheet.Tf = vMyD
                 Case TXT_BSheetBase_tw.Name : MyW1(I).MyBoxSheet.MyBaseSheet.Tw = vMyD
+                Case TXT_BSheetBase_alpha.Name : MyW1(I).MyBoxSheet.MyBaseSheet.Alpha = vMyD
             End Select
         Catch ex As Exception
 
@@ -301,7 +302,7 @@ Partial Public Class FRM_Wall
 
             EIW = MOD_SheetPiles.SheetPilePlasticSectionModulus(MyST, P3.GeneralInfo)
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
     Private Sub CBX_SoldierPile_keypressed(Sender As Object, e As KeyPressEventArgs) Handles CBX_SteelSection.KeyPress, _
