@@ -460,6 +460,8 @@ Partial Public Class FRM_Wall
                                 End If
                                 If (MyW.Beam.Type = 3 And MyW.UseDoubleChannel) Then
                                     MyW.Sact = Math.Round((2 * MyW.Beam.bf + MyW.ChannelOffset) / XC, 2)
+                                ElseIf (MyW.Beam.Type = 0 And MyW.UseDoubleChannel) Then
+                                    MyW.Sact = Math.Round((2 * MyW.Beam.bf + MyW.ChannelOffset) / XC, 2)
                                 Else
                                     MyW.Sact = Math.Round(MyW.Beam.bf / XC, 2)
                                 End If
@@ -540,6 +542,7 @@ Partial Public Class FRM_Wall
                     If (MyW.S < 0.3) Then MyW.S = Math.Min(1.5, Math.Round(3 * MyW.W, 2))
                     MyW.Spass = MyW.S
                     MyW.Sact = MyW.S
+                    MyW.Swater = MyW.S
 
                 Case 7
                     MyW.S = 1
