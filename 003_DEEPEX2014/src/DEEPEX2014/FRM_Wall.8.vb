@@ -156,7 +156,7 @@ Partial Public Class FRM_Wall
             MyW1(nLST).Diaphragm(mat).RStop(0).R = RebarFrom(Rebars, newValue)
             ' N is read again from its box, so Ast uses the count currently shown even if that box
             ' has not yet been validated.
-            MyW1(nLST).Diaphragm(mat).RStop(0).N = CDbl(TXT_NRtop.Text)
+            MyW1(nLST).Diaphragm(mat).RStop(0).N = Int(CDbl(TXT_NRtop.Text))
             MyW1(nLST).Diaphragm(mat).RStop(0).Ast = Math.Round(MyW1(nLST).Diaphragm(mat).RStop(0).R.Ast * MyW1(nLST).Diaphragm(mat).RStop(0).N, P3.GeneralInfo.RoundA)
             TXT_AsTop.Text = CStr(MyW1(nLST).Diaphragm(mat).RStop(0).Ast)
         End If
@@ -257,7 +257,7 @@ Partial Public Class FRM_Wall
         Me.Invalidate()
     End Sub
 
-    Private Sub TXT_Swater_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles TXT_Sact.Validating
+    Private Sub TXT_Swater_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles TXT_Swater.Validating
 
         Try
             Dim sunit As String = ""
@@ -266,7 +266,7 @@ Partial Public Class FRM_Wall
             Dim valinfo As Double = CDbl(sender.Text)
             Dim valmax As Double = CDbl(TXT_Sact.Text)
             If valinfo > valmax Then
-                sval = "The maximum active spacing below subgrade must be <= Sactive= " + CStr(valinfo) + " " + sunit
+                sval = "The maximum active spacing below subgrade must be <= Sactive= " + CStr(valmax) + " " + sunit
                 MsgBox(sval, MsgBoxStyle.OkOnly, "DEEP Warning:")
                 Throw New Exception(sval)
             End If
@@ -337,6 +337,7 @@ Partial Public Class FRM_Wall
                 Else
                     MyW1(nLST).Sact = Math.Min(MyW1(nLST).S, MyW1(nLST).Sact)
                 End If
+                MyW1(nLST).Swater = Math.Min(MyW1(nLST).Swater, MyW1(nLST).Sact)
             End If
             If getspass Then
                 MyW1(nLST).Spass = MyW1(nLST).S
@@ -348,12 +349,12 @@ Partial Public Class FRM_Wall
                 End If
             End If
 
-            If RB_SoldierPile.Checked Or RB_TangentPile.Checked Then
-                MyW1(nLST).Spass = Math.Min(MyW1(nLST).Spass, MyW1(nLST).S)
-                MyW1(nLST).Sact = Math.Min(MyW1(nLST).Sact, MyW1(nLST).S)
-            End If
 
 
+        End If
+        If RB_SoldierPile.Checked Or RB_TangentPile.Checked Then
+            MyW1(nLST).Spass = Math.Min(MyW1(nLST).Spass, MyW1(nLST).S)
+            MyW1(nLST).Sact = Math.Min(MyW1(nLST).Sact, MyW1(nLST).S)
         End If
         If RB_DiaphragmWall.Checked Then
             'Code for diaphragm wall
