@@ -104,6 +104,7 @@ Partial Public Class FRM_Wall
 
         Try
             ValidateNumber(sender)
+            X = CDbl(sender.Text)
 
             If X < 0 Or X > 100 Then Throw New Exception("Value must be between 0 and 100%")
 
@@ -181,6 +182,7 @@ Partial Public Class FRM_Wall
 
         Try
             ValidateNumber(sender)
+            X = CDbl(sender.Text)
 
 
             If X < 0 Or X > 100 Then Throw New Exception("Value must be between 0 and 100%")
@@ -238,10 +240,11 @@ Partial Public Class FRM_Wall
 
         Try
             ValidateNumber(sender)
+            X = CDbl(sender.Text)
             If X < 0 Or X > 100 Then Throw New Exception("Value must be between 0 and 100%")
 
             If MyW1(nLST).Beam.Type = 1 Then
-                X = CDbl(TXT_ConcIeffect.Text)
+                X = CDbl(TXT_ConcIeffect2.Text)
 
                 If MyW1(nLST).ConcreteEffectI <> X Then
                     MyW1(nLST).ConcreteEffectI = X
@@ -258,6 +261,7 @@ Partial Public Class FRM_Wall
 
                             RecalcConcIxx(P3)
                         Catch ex As Exception
+                            MsgBox(ex.Message, MsgBoxStyle.OkOnly, MyProgName & ": Warning")
                         End Try
                     End If
                 End If
@@ -612,7 +616,7 @@ Partial Public Class FRM_Wall
         Dim MaxRows As Integer = DGR1.Rows.Count - 1
 
         Try
-            Dim Str1 As String = DGR1(colIndex, rowIndex).Value
+            Dim Str1 As String = e.FormattedValue.ToString()
             ' Columns 0 and 2 must convert to a number and column 2 must be positive. Column 1
             ' accepts any text, and the other columns are not checked.
             Select Case colIndex
@@ -629,10 +633,11 @@ Partial Public Class FRM_Wall
             Str1 = e.FormattedValue.ToString()
         Catch ex As Exception
 
-            ' On failure the cell is reset to 1. e.Cancel is not set, so the edit still leaves the
+            ' On failure the cell is reset to 1. e.Cancel is set, so the edit stays in the
             ' cell.
             MsgBox("Values not allowed", MsgBoxStyle.OkOnly, MyProgName & ": Warning")
             DGR1(colIndex, rowIndex).Value = 1
+            e.Cancel = True
 
         End Try
 
