@@ -94,20 +94,23 @@ Partial Public Class FRM_Wall
     End Sub
 
     ''' <summary>
-    ''' Mode 0 is set before generating and mode 2 after, so a wall that goes through this button
-    ''' always ends in mode 2. If generation throws, USERPLATE keeps its previous values.
+    ''' Mode 0 is set before generating and mode 2 after a successful generation. If generation
+    ''' throws, the error is shown and USERPLATE and the previous mode are kept.
     ''' </summary>
     Private Sub BTN_FEM_PROP_CAL_Click(sender As Object, e As System.EventArgs) Handles BTN_FEM_PROP_CAL.Click
 
         Dim strErr As String = Nothing
+        Dim oldMode = MyW1(nLST).FEM3DMODE
         Try
             MyW1(nLST).FEM3DMODE = 0
             MyW1(nLST).USERPLATE = Plate3DpropertyGenerator.GeneratePlate3DfromWallSection(MyW1(nLST), Project3D.GeneralInfo, Project3D, strErr)
         Catch ex As Exception
+            MyW1(nLST).FEM3DMODE = oldMode
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, MyProgName & ": Error")
+            Exit Sub
         End Try
         MyW1(nLST).FEM3DMODE = 2 'el usuario modificó los parámetros
-        ' Refreshes the plate fields from the stored plate, so after a failed generation they show
-        ' the old values.
+        ' Refreshes the plate fields from the stored plate.
         UpdateUserPlateProp(MyW1(nLST).USERPLATE)
 
     End Sub
