@@ -283,7 +283,7 @@ Partial Public Class FRM_Wall
                     Call CopyWallSection(MyW1(i), P3.WallSections(i), True, True, True)
                 Next
             Catch ex As Exception
-
+                MsgBox(ex.ToString, MsgBoxStyle.Critical, "Error copying wall sections")
             End Try
 
             ' IDs are checked, templates updated and design sections matched through InWindex
