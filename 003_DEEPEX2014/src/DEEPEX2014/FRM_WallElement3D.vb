@@ -142,8 +142,8 @@ Public Class FRM_WallElement3D
                 o.WallSectionTag = Project3D.WallSections(CBX_WALL.SelectedIndex - 1).Tag
         End Select
 
-        ' Both elevations must parse as numbers, or CDbl throws after the fields above have
-        ' already been written.
+        ' Both elevations are checked as numbers in BTNOk_Click before GetFRM runs, so CDbl
+        ' does not throw after the fields above have been written.
         o.Bottom = CDbl(TXT_BOT.Text)
         o.Top = CDbl(TXT_TOP.Text)
         o.ConnectionBotFixityType = CBX_CON_BOT.SelectedIndex
@@ -173,6 +173,10 @@ Public Class FRM_WallElement3D
     End Sub
 
     Private Sub BTNOk_Click(sender As System.Object, e As System.EventArgs) Handles BTNOk.Click
+        If Not IsNumeric(TXT_BOT.Text) OrElse Not IsNumeric(TXT_TOP.Text) Then
+            MessageBox.Show("Bottom and top elevations must be numbers.")
+            Return
+        End If
         GetVals = True
         ' Hide ends ShowDialog but keeps the controls readable for GetFRM.
         Me.Hide()
