@@ -23,6 +23,7 @@ Public Class FRM_WallPerimeter
     Dim iWallPerOriginal() As Integer
     Dim iSurOriginal() As Integer
     Dim iWalesOriginal() As Integer
+    Dim deletingSegmentIndex As Integer = -1
 
 
     Sub New(ByRef xDoc As XmlDocument, ByRef node As XmlElement)
@@ -478,7 +479,7 @@ L0:                 WPS(i_per).SEGS(J).EndPT.N1 = I2
 
                 Case 7
                     For I2 = 0 To Project3D.DesignSections.GetUpperBound(0)
-                        If Me.DGR.Item(7, J).Value = Me.COL_DES.Items(I2) Then
+                        If e.FormattedValue = Me.COL_DES.Items(I2) Then
                             WPS(i_per).SEGS(J).DSindex = I2
                         End If
                     Next
@@ -486,7 +487,7 @@ L0:                 WPS(i_per).SEGS(J).EndPT.N1 = I2
                 Case 8
 
                     For I2 = 0 To 1
-                        If Me.DGR.Item(8, J).Value = Me.COL_WALLINDEX.Items(I2) Then
+                        If e.FormattedValue = Me.COL_WALLINDEX.Items(I2) Then
                             WPS(i_per).SEGS(J).WallIndex = I2
                         End If
                     Next
@@ -597,8 +598,8 @@ L0:                 WPS(i_per).SEGS(J).EndPT.N1 = I2
             WP(I2).W_Index = WPS(I2).W_Index
             '--------- UPDATE SEGMENTS
             WP(I2).SEGS.Clear()
-            ' CopyTo copies the whole perimeter and runs once per segment. A perimeter with no
-            ' segments gets only its name, tag and indexes.
+            ' CopyTo copies the whole perimeter and runs once per segment, or once after the loop
+            ' for a perimeter with no segments.
             For J = 0 To seg_cnt
                 WP(I2).AddNewSegment()
                 ' Blank segment names become SEG_0, SEG_1 and so on before copying.
@@ -608,6 +609,7 @@ L0:                 WPS(i_per).SEGS(J).EndPT.N1 = I2
                 WPS(I2).CopyTo(WP(I2), True, I3, Project3D)
 
             Next
+            If seg_cnt < 0 Then WPS(I2).CopyTo(WP(I2), True, I3, Project3D)
         Next
     End Sub
 
@@ -728,9 +730,10 @@ L0:                 WPS(i_per).SEGS(J).EndPT.N1 = I2
 
                 Dim rowNum As Integer = Me.DGR.CurrentRow.Index
                 If rowNum < 0 Then rowNum = 0
-                ' For example, rowNum 0 and 5 points give 4 for a closed perimeter, or 3 for an
-                ' open one.
-                Dim lastItemIndex As Integer = rowNum + Project3D.Perimeters3D(I_per).PTS.Count - 1
+                Dim firstNewIndex As Integer = WPS(I_WP).SEGS.Count
+                ' For example, no existing segments and 5 points give 4 for a closed perimeter, or
+                ' 3 for an open one.
+                Dim lastItemIndex As Integer = firstNewIndex + Project3D.Perimeters3D(I_per).PTS.Count - 1
                 If Project3D.Perimeters3D(I_per).IsOpen = True Then
                     lastItemIndex += -1
                 End If
@@ -738,7 +741,7 @@ L0:                 WPS(i_per).SEGS(J).EndPT.N1 = I2
                 ' II restarts at the last node index before the NF nodes were appended, so the
                 ' k-th variable point gets the k-th NF node created above.
                 II = I2
-                For I = 0 To Project3D.Perimeters3D(I_per).PTS.Count - 1 - CInt(Project3D.Perimeters3D(I_per).IsOpen)
+                For I = 0 To Project3D.Perimeters3D(I_per).PTS.Count - 1 + CInt(Project3D.Perimeters3D(I_per).IsOpen)
                     segCNT = I + rowNum
                     WPS(I_WP).AddNewSegment()
                     segCNT = WPS(I_WP).SEGS.Count - 1
@@ -758,7 +761,7 @@ L0:                 WPS(i_per).SEGS(J).EndPT.N1 = I2
 
                 II = I2
                 For I = 1 To Project3D.Perimeters3D(I_per).PTS.Count - 1
-                    segCNT = I + rowNum - 1
+                    segCNT = I + firstNewIndex - 1
 
                     If Project3D.Perimeters3D(I_per).IsVAR(I) = False Then
                         WPS(I_WP).SEGS(segCNT).EndPT = Project3D.Perimeters3D(I_per).PTS(I).clone
@@ -776,7 +779,7 @@ L0:                 WPS(i_per).SEGS(J).EndPT.N1 = I2
                     WPS(I_WP).SEGS(segCNT).ToeType = 0
                     WPS(I_WP).SEGS(segCNT).L1 = WPS(I_WP).SEGS(rowNum).L1
                     WPS(I_WP).SEGS(segCNT).L2 = WPS(I_WP).SEGS(rowNum).L2
-                    WPS(I_WP).SEGS(lastItemIndex).EndPT = WPS(I_WP).SEGS(rowNum).StartPT.clone
+                    WPS(I_WP).SEGS(lastItemIndex).EndPT = WPS(I_WP).SEGS(firstNewIndex).StartPT.clone
                     WPS(I_WP).SEGS(lastItemIndex).StartPT = WPS(I_WP).SEGS(lastItemIndex - 1).EndPT.clone
                 End If
 
@@ -791,8 +794,8 @@ L0:                 WPS(i_per).SEGS(J).EndPT.N1 = I2
     End Sub
 
     ''' <summary>
-    ''' Both branches enable CBX_PerONLY and disable the segment group. Only the
-    ''' perimeter-generation controls follow the check box.
+    ''' Both branches enable CBX_PerONLY. The segment group and the perimeter-generation controls
+    ''' follow the check box.
     ''' </summary>
     Private Sub CHK_UsePerOnly_CheckedChanged(sender As Object, e As EventArgs) Handles CHK_UsePerOnly.CheckedChanged
 
@@ -806,7 +809,7 @@ L0:                 WPS(i_per).SEGS(J).EndPT.N1 = I2
 
         Else
             Me.CBX_PerONLY.Enabled = True
-            Me.GroupBox2.Enabled = False
+            Me.GroupBox2.Enabled = True
             Me.BTN_FromPerimeter.Enabled = True
             Me.CBX_PER.Enabled = True
         End If
@@ -864,15 +867,21 @@ L0:                 WPS(i_per).SEGS(J).EndPT.N1 = I2
 
     End Sub
 
+    Private Sub DGR_UserDeletingRow(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DGR.UserDeletingRow
+        deletingSegmentIndex = e.Row.Index
+    End Sub
+
     Private Sub DGR_UserDeletedRow(sender As Object, e As DataGridViewRowEventArgs) Handles DGR.UserDeletedRow
         'User deletion segment from the grid.
         'Do the same from the WPS(selectedWP)
         Dim selectedWP As Integer = Me.LST_WP.SelectedIndex
         ' Grid rows and SEGS share the same index.
-        If e.Row.Index < 0 Then Return
+        Dim rowIndex As Integer = deletingSegmentIndex
+        deletingSegmentIndex = -1
+        If rowIndex < 0 Then Return
         Try
             Dim seg_cnt As WallPerimeter = WPS(selectedWP)
-            seg_cnt.SEGS.RemoveAt(e.Row.Index)
+            seg_cnt.SEGS.RemoveAt(rowIndex)
         Catch ex As Exception
 
         End Try
