@@ -51,8 +51,22 @@ Public Class FRM_WallSegmentItemSelect
             PAN_ITEM.Visible = False
         Else
             UpdateWallSegList(Project3D.WallPerimeters(idx), CBX_WSEG)
+            If IsWallItem Then PAN_ITEM.Visible = True
         End If
 
+    End Sub
+
+    Private Sub CBX_WSEG_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CBX_WSEG.SelectedIndexChanged
+        If IsWallItem = False Then Exit Sub
+        Dim idx3 As Integer = CBX_WP.SelectedIndex - 1
+        Dim idx2 As Integer = CBX_WSEG.SelectedIndex - 1
+        If idx3 >= 0 AndAlso idx2 >= 0 AndAlso Project3D.GetSegmentDxByTag(Project3D.WallPerimeters(idx3).SEGS(idx2).Tag) IsNot Nothing Then
+            UpdateWallItemList(Project3D.WallPerimeters(idx3).SEGS(idx2), CBX_Item, Project3D)
+        Else
+            CBX_Item.Items.Clear()
+            CBX_Item.Items.Add("Not selected")
+        End If
+        CBX_Item.SelectedIndex = 0
     End Sub
 
     Private Sub UpdateWallPerList(ByRef P3 As Project3D_Deep, ByRef c As ComboBox)
@@ -114,6 +128,7 @@ Public Class FRM_WallSegmentItemSelect
                     CBX_WP.SelectedIndex = Tags(0).Index1 + 1
                     CBX_WSEG.SelectedIndex = Tags(0).Index2 + 1
                     UpdateWallItemList(P3.WallPerimeters(Tags(0).Index1).SEGS(Tags(0).Index2), CBX_Item, P3)
+                    CBX_Item.SelectedIndex = Tags(0).Index3 + 1
                 End If
             End If
 
