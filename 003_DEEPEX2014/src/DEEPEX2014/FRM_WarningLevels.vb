@@ -123,6 +123,12 @@ Public Class FRM_WarningLevels
     End Sub
 
     Private Sub BTN_Ok_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BTN_Ok.Click
+        For Each R As DataGridViewRow In DGV.Rows
+            If Not R.IsNewRow AndAlso (Not IsNumeric(R.Cells(0).Value) OrElse Not IsNumeric(R.Cells(1).Value)) Then
+                MsgBox("Each threshold must be a number.")
+                Exit Sub
+            End If
+        Next
         getVals = True
         ' Hiding a modal form ends the ShowDialog call in the constructor.
         Me.Hide()
