@@ -321,7 +321,7 @@ Partial Public Class FRM_WaveOptions
             PAN_ASCE.Visible = False
         End If
 
-        If CBX_DesignMethod.SelectedIndex = 12 Then
+        If CBX_DesignMethod.SelectedIndex = 11 Or CBX_DesignMethod.SelectedIndex = 12 Then
             PAN_ASCE.Visible = True
         Else
             PAN_ASCE.Visible = False
