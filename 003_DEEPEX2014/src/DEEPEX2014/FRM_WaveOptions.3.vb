@@ -73,7 +73,7 @@ Partial Public Class FRM_WaveOptions
 
     Private Sub BTN_Cr_EST_Click(sender As Object, e As EventArgs) Handles BTN_Cr_EST.Click
         ' The menu opens 30 right and 60 down from the button's Location.
-        Me.CNTM_Cr.Show(Me.BTN_Cr_EST.Location.X + 30, Me.BTN_Cr_EST.Location.Y + 60)
+        Me.CNTM_Cr.Show(Me.BTN_Cr_EST.Parent, New System.Drawing.Point(Me.BTN_Cr_EST.Location.X + 30, Me.BTN_Cr_EST.Location.Y + 60))
     End Sub
 
     Private Sub CBX_Overtopping_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CBX_Overtopping.SelectedIndexChanged
