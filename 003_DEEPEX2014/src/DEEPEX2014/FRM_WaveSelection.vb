@@ -83,7 +83,7 @@ Public Class FRM_WaveSelection
             End If
 
             '(assign values to form)
-            TXT_Hs.Text = Math.Round(hc * 1.5, iRR)
+            TXT_Hs.Text = hc
             TXT_H.Text = hc
             TXT_Tp.Text = tc
 
