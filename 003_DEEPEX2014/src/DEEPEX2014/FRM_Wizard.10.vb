@@ -125,7 +125,9 @@ Partial Public Class FRM_Wizard
         Dim D0 As Double = 0
         Try
             If GridsAreUpdatingB Then Exit Sub
-            Str = sender.item(c, r).Value.ToString
+            c = e.ColumnIndex
+            r = e.RowIndex
+            Str = e.FormattedValue.ToString
             '
             ' CHECK  INPUT IS  NUMERIC
             '------------------------------------
@@ -134,7 +136,7 @@ Partial Public Class FRM_Wizard
                     Try
                         D = CType(Str, Double)
                     Catch ex As Exception
-                        Str = "2"
+                        DGR.Item(c, r).Value = 2
                         Exit Select
                     End Try
 
@@ -212,7 +214,7 @@ Partial Public Class FRM_Wizard
                     Delta = TXT_h2B.Text
                     D += Delta
                     DGR.Item(1, r).Value = D
-                    D = CType(Str, Double)
+                    D = Math.Abs(CType(Str, Double))
                     DGR.Item(2, r).Value = TXT_Top.Text - D
 
                 ' Edits to column 1 do not change the other columns.
