@@ -526,7 +526,7 @@ STAGES_DONE:
 
                                         Case Else
                                             If mangle < 90 And mangle > -90 Then
-                                                DS.Supports(NS).Angle = mangle + 90.0# + DS.Supports(i).Angle 'for surcharge directions..is X sense.
+                                                DS.Supports(NS).Angle = mangle + 90.0# 'for surcharge directions..is X sense.
                                             ElseIf mangle > 90 And mangle < 270 Then
                                                 DS.Supports(NS).Angle = mangle - 90.0#
                                             ElseIf mangle > -270 And mangle < -90 Then
@@ -1064,7 +1064,7 @@ SKIP_TIEBACK_SETUP:
                 MSG = "The current design standards appear to be inconsistent with the Design Approach combinations (Load combinations)." & vbCrLf
                 MSG = MSG & "Would you like to apply the suggested structural and other settings?" & vbCrLf
 
-                If GeneralCodeModes(i).ExamineDSconsistentWithCodeMode(P3.DesignSections(ItemTEMP), MSG) Then
+                If GeneralCodeModes(i).ExamineDSconsistentWithCodeMode(P3.DesignSections(nIDX(ItemTEMP)), MSG) Then
                     sDSNAME = "Warning: Possible inconsistent standards"
 
                     ' Accepting applies the code mode's settings to every design section and
@@ -1494,7 +1494,7 @@ SKIP_TIEBACK_SETUP:
                 ' ever lowered by Math.Min, never raised.
                 ZMIN0 = ZMIN0 + 10
             Else
-                BOTTOM_CHANGE_FOR_TIES = BOTTOM_CHANGE_FOR_TIES - 10
+                BOTTOM_CHANGE_FOR_TIES = ZMIN0 - 10
                 ZMIN0 = ZMIN0 + 5
             End If
 
@@ -1714,7 +1714,7 @@ SKIP_TIEBACK_SETUP:
                     PER1 = New Perimeter3D(True)
                     PER1.Name = "Wall perimeter"
                     P3.Perimeters3D.AddRange(PER1)
-                    ipe = 0
+                    ipe = P3.Perimeters3D.Count - 1
                 End If
                 P3.Surfaces3D(iSurf).iPER = ipe
             Else
@@ -1727,16 +1727,15 @@ SKIP_TIEBACK_SETUP:
                 ReDim Sa.Zuser(NSTA)
                 ReDim Sa.IsActive(NSTA)
 
-                P3.Surfaces3D.Add(Sa)
-
                 PER1 = New Perimeter3D(True)
                 PER1.Name = "Wall perimeter"
                 P3.Perimeters3D.AddRange(PER1)
-                ipe = 0
+                ipe = P3.Perimeters3D.Count - 1
 
                 Sa.UsePerimeter = True
                 Sa.iPER = ipe
                 P3.Surfaces3D.Add(Sa)
+                iSurf = P3.Surfaces3D.Count - 1
             End If
 
             PER1.PTS.Clear()
