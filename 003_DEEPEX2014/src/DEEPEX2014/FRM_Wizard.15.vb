@@ -91,8 +91,9 @@ Partial Public Class FRM_Wizard
                         yp = di
                         ' Levels start at di and step by Dtie + dh1 while still above dmax, so a
                         ' level exactly at dmax is left out. With di = 2, Dtie = 3, dh1 = 1 and
-                        ' dmax = 10 the depths are 2 and 6. If di >= dmax, Ns stays -1. Dtie + dh1
-                        ' must be positive or the loop never ends.
+                        ' dmax = 10 the depths are 2 and 6. If di >= dmax, Ns stays -1. A Dtie + dh1
+                        ' that is not positive is reported as an error.
+                        If yp < dmax AndAlso Dtie + dh1 <= 0 Then Throw New ArgumentException("The support spacing must be greater than zero.")
                         Do While yp < dmax
                             Ns = Ns + 1
                             ReDim Preserve yc(Ns)
@@ -115,7 +116,7 @@ Partial Public Class FRM_Wizard
                         yc(i) = ybot - FRM.DGR(0, i).Value
                     Next i
                 Catch ex As Exception
-
+                    Throw
                 End Try
             ElseIf FRM.RB_SegmentedWall.Checked Then
 
@@ -139,7 +140,7 @@ Partial Public Class FRM_Wizard
 
                     Next i
                 Catch ex As Exception
-
+                    Throw
                 End Try
 
             ElseIf FRM.RB_TIERED.Checked Then
@@ -198,11 +199,11 @@ Partial Public Class FRM_Wizard
                                             End If
                                         End If
                                         If FRM.CHK_TBModelAsWires.Checked Then
-                                            For i = FirstTieback To Ns
+                                            For i = 0 To Ns
                                                 P3.Tiebacks(i).UseWire = True
                                             Next i
                                         Else
-                                            For i = FirstTieback To Ns
+                                            For i = 0 To Ns
                                                 P3.Tiebacks(i).UseWire = False
                                             Next i
                                         End If
@@ -347,7 +348,7 @@ Partial Public Class FRM_Wizard
                             TieAngle = -FRM.TXT_Angle.Text - 180
 
                             If FRM.CHK_RakersToSamePoint.Checked = False Then
-                                If Math.Abs(Math.Sin(TieAngle * Math.PI / 180)) = 0 Or Math.Abs(Math.Sin(TieAngle * Math.PI / 180)) = 1 Then 'vertical raker or horizontal raker[ie a horizontal strut]
+                                If Math.Round(Math.Abs(Math.Sin(TieAngle * Math.PI / 180)), 9) = 0 Or Math.Round(Math.Abs(Math.Sin(TieAngle * Math.PI / 180)), 9) = 1 Then 'vertical raker or horizontal raker[ie a horizontal strut]
                                     Lfree = FRM.TXT_B.Text
                                 Else
                                     VertDist = Math.Abs(yc(i) - (DS.Staging(0).MyWall.Top - FRM.TXT_D.Text))
@@ -356,7 +357,7 @@ Partial Public Class FRM_Wizard
                                     ' 0.5 = 12.
                                     Lfree = VertDist / Math.Abs(Math.Sin(TieAngle * Math.PI / 180))
                                     MaxLfree = FRM.TXT_B.Text
-                                    If (Lfree * Math.Cos(TieAngle * Math.PI / 180)) > MaxLfree Then Lfree = MaxLfree / Math.Cos(TieAngle * Math.PI / 180)
+                                    If (Lfree * Math.Abs(Math.Cos(TieAngle * Math.PI / 180))) > MaxLfree Then Lfree = MaxLfree / Math.Abs(Math.Cos(TieAngle * Math.PI / 180))
                                 End If
                             Else 'if all support point at same toe point
                                 If Math.Abs(Math.Sin(TieAngle * Math.PI / 180)) = 0 Or Math.Abs(Math.Sin(TieAngle * Math.PI / 180)) = 1 Then 'vertical raker or horizontal raker[ie a horizontal strut]
