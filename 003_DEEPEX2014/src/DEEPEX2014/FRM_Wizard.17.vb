@@ -273,9 +273,9 @@ Partial Public Class FRM_Wizard
                     DS.Surcharges(0).SetActive(I, True)
                     DS.Surcharges(0).SetZ(0, MyW.Top, I)
                     DS.Surcharges(0).SetZ(1, MyW.Top - L, I)
-                    ' A load deeper than the wall is cut at the toe, and its top intensity is
-                    ' scaled by (L − wall length)/L. With L = 12, wall 8 and Q = 30, QS = 30·4/12
-                    ' = 10.
+                    ' A load deeper than the wall is cut at the toe. Its top intensity stays Q and
+                    ' its toe intensity is Q·(L − wall length)/L. With L = 12, wall 8 and Q = 30,
+                    ' QS = 30·4/12 = 10.
                     If L <= MyW.L Then
                         DS.Surcharges(0).Q(I).qX1 = Q
                         DS.Surcharges(0).Q(I).qX2 = 0.0#
@@ -285,8 +285,8 @@ Partial Public Class FRM_Wizard
                         Dim LS As Double = L - MyW.L
                         Dim QS As Double = Q * LS / L
                         DS.Surcharges(0).Q(I).Z2 = MyW.Top - MyW.L
-                        DS.Surcharges(0).Q(I).qX1 = QS
-                        DS.Surcharges(0).Q(I).qX2 = 0.0#
+                        DS.Surcharges(0).Q(I).qX1 = Q
+                        DS.Surcharges(0).Q(I).qX2 = QS
                         DS.Surcharges(0).Q(I).qZ1 = 0.0#
                         DS.Surcharges(0).Q(I).qZ2 = 0.0#
 
@@ -336,6 +336,11 @@ Partial Public Class FRM_Wizard
                     DS.Surcharges(1).RedimStages(nST)
                     DS.Surcharges(1).X1 = MyW.X
                     DS.Surcharges(1).X2 = MyW.X
+                    DS.Surcharges(1).WallIndex = iWall
+                    If iWall = 1 Then
+                        DS.Surcharges(1).X1 = DS.Staging(iWall).MyWall.X
+                        DS.Surcharges(1).X2 = DS.Surcharges(1).x(0)
+                    End If
                     DS.Surcharges(1).IsOnWall = True
                     DS.Surcharges(1).IsSurface = False
                     For I = 0 To nST
@@ -369,6 +374,7 @@ Partial Public Class FRM_Wizard
                             ' With supports, the strip starts behind the far end of the first
                             ' support (fixed plus free length).
                             XwR = DS.Staging(nWalls).S(iñ).GetSurfaceELleftX - DS.Supports(0).Lfix - DS.Supports(0).Lfree
+                            TS = DS.Staging(0).S(0).SurfaceL(0).Y
                             X2 = XwR - CDbl(TXT_Q_STRIP_L.Text)
                         Else
                             XwR = DS.Staging(0).MyWall.X - CDbl(TXT_Q_Behind.Text)
