@@ -149,7 +149,7 @@ Partial Public Class FRM_Wizard
             If j > 1 Then
                 For m = 1 To j - 1
                     'in between
-                    QVv = 0.5 * (Ptb(m) - Ptb(m + 1))
+                    QVv = 0.5 * (Ptb(m - 1) - Ptb(m))
                     Y01 = 0.5 * (Ptb(m) - Ptb(m + 1))
                     Load(m) = ((Y01 + QVv)) * MyUplift
                     Y02 = Math.Min(Ptb(m) + QVv, MyCurrentEL)
@@ -363,7 +363,7 @@ Partial Public Class FRM_Wizard
                 SEC(k).SL.RSbot(0).C = SEC(k).SL.RStop(0).C
                 SEC(k).SL.Rv = Rebars(1)
                 SEC(k).SL.Sh = 8 * UnitConvert(0).Dx / UnitConvert(Project3D.GeneralInfo.UnitSystem - 1).Dx
-                SEC(k).SL.Sv = SEC(k).SL.Sv
+                SEC(k).SL.Sv = SEC(k).SL.Sh
                 ' No selected material (-1) falls back to material 0.
                 SEC(k).SteelMatIndex = Math.Max(CBX_RingSteelMat.SelectedIndex, 0)
             End If
