@@ -349,6 +349,7 @@ Partial Public Class FRM_Wizard
             ' Clears the visible box at once. The next DrawWallSec replaces it with a new bitmap.
             With Me.PIC_Draw1.CreateGraphics
                 .Clear(Me.PIC_Draw1.BackColor)
+                .Dispose()
             End With
 
             Try
@@ -364,6 +365,7 @@ Partial Public Class FRM_Wizard
         Else
             WindX = CBX_RT_WALL.SelectedIndex
             Dim FRM As New FRM_RT_Wall(True, NewWallSec, WindX, 0, nSectionCur)
+            FRM.Dispose()
             CBX_RT_WALL.SelectedIndex = WindX
         End If
 
@@ -440,6 +442,7 @@ Partial Public Class FRM_Wizard
 
         ' The preview is redrawn into a new bitmap sized to the picture box. A zero-size box, such
         ' as on a minimized form, makes the Bitmap constructor throw, and DrawWallSec swallows it.
+        Dim oldBmp As Image = bmpGEN
         bmpGEN = New Bitmap(PIC_Draw1.Width, PIC_Draw1.Height)
         Dim g As Graphics = Graphics.FromImage(bmpGEN)
         g.Clear(Me.PIC_Draw1.BackColor)
@@ -455,7 +458,9 @@ Partial Public Class FRM_Wizard
             DrawRT_Wall(g, (PIC_Draw1.Height), (PIC_Draw1.Width))
         End If
 
+        g.Dispose()
         PIC_Draw1.Image = bmpGEN
+        If oldBmp IsNot Nothing Then oldBmp.Dispose()
         PIC_Draw1.Refresh()
 
     End Sub
