@@ -216,7 +216,7 @@ Partial Public Class FRM_Wizard
             Me.ChangeProblemTypeParameters(MyProblemType)
             Me.TXT_Nsupports.Text = NoSupports
             If NoSupports < 1 Then
-                If (MyProblemType <> ProblemType_SegmentedUnderpin) Or (MyProblemType <> ProblemType_SoilnailWall) Then Me.RB_Cantilever.Checked = True
+                If (MyProblemType <> ProblemType_SegmentedUnderpin) And (MyProblemType <> ProblemType_SoilnailWall) Then Me.RB_Cantilever.Checked = True
             End If
 
 
@@ -493,6 +493,7 @@ Partial Public Class FRM_Wizard
             ' Default excavation width is six times the depth, rounded, and never below 8. A depth
             ' of 1 gives 8; a depth of 12 gives 72.
             Me.TXT_B.Text = Math.Max(Math.Round(6 * (ELground - ELexc), 0), 8)
+            If ExcWidth > 0 Then Me.TXT_B.Text = ExcWidth
 
             Me.CHK_EquallySpace.Checked = True
             Me.RB_Q_Strip.Checked = True
