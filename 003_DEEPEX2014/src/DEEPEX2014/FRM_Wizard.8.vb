@@ -89,7 +89,7 @@ Partial Public Class FRM_Wizard
         If RB_SecantPile.Checked Then W1.WallType = 2
         If RB_TangentPile.Checked Then W1.WallType = 3
         If RB_DiaphragmWall.Checked Then W1.WallType = 4
-        If RB_Custom.Checked Then W1.WallType = 5
+        If RB_SPTCWall.Checked Then W1.WallType = 5
         If RB_RT_Wall.Checked Then W1.WallType = 7
 
         W1.Sheet.Designation = CBX_SheetPile1.Text
@@ -209,7 +209,7 @@ Partial Public Class FRM_Wizard
                 Case 5 'is the wall is an SPTC
                     MyW.W = Math.Round(MyW.Diaphragm(0).H / 100, 2) ' wall thickness (m) = height (mm) /100 (convert in m)
                     MyW.W = Math.Max(MyW.W, Math.Round((((MyW.Beam.D ^ 2 + MyW.Beam.bf ^ 2) ^ 0.5) + 10) / 100, 2))
-                    MyW.Diaphragm(0).H = Math.Max(Math.Round(MyW.W * 12, 1), MyW.Diaphragm(0).H)
+                    MyW.Diaphragm(0).H = Math.Max(Math.Round(MyW.W * 100, 1), MyW.Diaphragm(0).H)
                     MyW.S = MyW.S 'pile spacing (m) = pile spacing (m)
                     ' A spacing of 0.3 m or more is kept; otherwise it is three wall widths capped
                     ' at 1.5 m, e.g. W = 0.4 gives 1.2.
