@@ -249,7 +249,7 @@ Partial Class FRM_Wizard
 
                             ' The left surface in the new stage rises to the top of the next
                             ' block, capped at the wall top.
-                            Dim NewCurrentSurfaceOnRightEL = DS.Staging(previousStageIndex).RT_Wal.Blocks(blockIndex + 1).pt(3).Y
+                            Dim NewCurrentSurfaceOnRightEL = DS.Staging(previousStageIndex).RT_Wal.Blocks(Math.Min(blockIndex + 1, DS.Staging(previousStageIndex).RT_Wal.Blocks.Count - 1)).pt(3).Y
                             NewCurrentSurfaceOnRightEL = Math.Min(NewCurrentSurfaceOnRightEL, HwallTop)
                             DeepCommandCenter.SetSurfaceLevelLeft(DS, NewCurrentSurfaceOnRightEL, CurrentStage, P3)
                         End If
@@ -313,7 +313,7 @@ Partial Class FRM_Wizard
             ' This is the fallback when there are no supports: the zone reaches Lanchor behind the
             ' wall, shifted 0.01 toward it.
             Dim A1 As Double = ELwallBTM - Lanchor + 0.01
-            Dim L1 As Double = A1
+            Dim L1 As Double = Lanchor
 
             If DS.Supports.Count > 0 Then 'measure from the bottom of the highest...
                 With DS.Supports(DS.Supports.Count - 1)
