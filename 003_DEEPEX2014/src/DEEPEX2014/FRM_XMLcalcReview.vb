@@ -72,7 +72,7 @@ Public Class FRM_XMLcalcReview
     Private Sub UpdateXMLcalcs(ByRef DS As DesignSection)
         Try
             mathXml.Clear()
-            Project3D.DesignSections(nDesignSection).Supports(0).MyXML(1).AddToListOfString(mathXml)
+            DS.Supports(0).MyXML(1).AddToListOfString(mathXml)
             produceMathReport()
             Dim starupPath As Object
             starupPath = System.IO.Path.GetDirectoryName([Assembly].GetExecutingAssembly().Location)
