@@ -103,11 +103,11 @@ Partial Friend Class FRM_femSoilMaterials
         Dim cur = System.Globalization.CultureInfo.CurrentCulture
 
         ' Invariant culture is tried first, so the current culture is used only for text the
-        ' invariant parse rejects. With AllowThousands, "1,500" gives 1500. Unparsable or empty
+        ' invariant parse rejects. Where the current culture groups with a comma, "1,500" gives 1500. Unparsable or empty
         ' text keeps the value already on the soil.
         Dim parseD = Function(txt As String, fallback As Double) As Double
                          Dim d As Double
-                         If Double.TryParse(txt, Globalization.NumberStyles.Float Or Globalization.NumberStyles.AllowThousands,
+                         If Double.TryParse(txt, Globalization.NumberStyles.Float,
                                             inv, d) Then Return d
                          If Double.TryParse(txt, Globalization.NumberStyles.Float Or Globalization.NumberStyles.AllowThousands,
                                             cur, d) Then Return d
@@ -246,6 +246,10 @@ Partial Friend Class FRM_femSoilMaterials
         engineProcess.WaitForExit()
         Dim ExitCode As Integer = engineProcess.ExitCode << 24 >> 24 ' the engine's code, read back as the signed byte a process status is on Linux
         engineProcess.Dispose()
+        If ExitCode <> 0 Then
+            MsgBox("The soil test engine ended with exit code " & ExitCode & ".")
+            Return
+        End If
 
         Trixialresults = New FEMtriaxialResults()
         ' The engine writes its results to OUTtriaxial.txt in the model folder.
