@@ -1995,7 +1995,7 @@ Partial Class FRM_femSoilMaterials
         Me.Tab_MohrCoulomb.Padding = New System.Windows.Forms.Padding(3)
         Me.Tab_MohrCoulomb.Size = New System.Drawing.Size(353, 501)
         Me.Tab_MohrCoulomb.TabIndex = 0
-        Me.Tab_MohrCoulomb.Text = "ra"
+        Me.Tab_MohrCoulomb.Text = "Mohr Coulomb"
         '
         'GroupBox3
         '
