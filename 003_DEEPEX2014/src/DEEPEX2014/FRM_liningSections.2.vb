@@ -15,6 +15,8 @@ Namespace DEEPEX2014
 Partial Friend Class FRM_liningSections
     Inherits System.Windows.Forms.Form
 
+    Private savedSectionPages As New System.Collections.Generic.List(Of System.Windows.Forms.TabPage)
+
 
 
     Private Sub TXT_tp_TextChanged(sender As Object, e As EventArgs) Handles TXT_tp.Validated
@@ -66,6 +68,14 @@ Partial Friend Class FRM_liningSections
 
 
         Dim sect As String = sender.SelectedItem.CategoryName.ToString
+
+        If savedSectionPages.Count > 0 AndAlso label <> GAL_Linings.Items(9).TooltipText.ToString Then
+            TABCL_sections.TabPages.Clear()
+            For Each p As System.Windows.Forms.TabPage In savedSectionPages
+                TABCL_sections.TabPages.Add(p)
+            Next
+            savedSectionPages.Clear()
+        End If
 
         Select Case label
 
@@ -126,7 +136,7 @@ Partial Friend Class FRM_liningSections
                 TABCL_options.TabPages.Add(tabDesign)
 
 
-                liningstemp(LST.SelectedIndex) = New LiningSection()
+                liningstemp(LST.SelectedIndex) = New LiningSection() With {.name = liningstemp(LST.SelectedIndex).name}
 
             Case GAL_Linings.Items(6).TooltipText.ToString
 
@@ -166,6 +176,11 @@ Partial Friend Class FRM_liningSections
                 clearTabsUntilzero()
 
                 ' TABCL_sections is emptied so the corrugated sheet page is the only page left.
+                If savedSectionPages.Count = 0 Then
+                    For Each p As System.Windows.Forms.TabPage In TABCL_sections.TabPages
+                        savedSectionPages.Add(p)
+                    Next
+                End If
                 TABCL_sections.TabPages.Clear()
                 TABCL_sections.TabPages.Add(TAB_CorSheet)
 
