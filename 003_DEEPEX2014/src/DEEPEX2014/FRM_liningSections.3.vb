@@ -268,7 +268,7 @@ Partial Class FRM_liningSections
         ' Any failure, such as a missing file or a short row, is swallowed. The boxes then keep
         ' whatever was written before it.
         Try
-            Dim read As New IO.StreamReader(filetextName)
+            Using read As New IO.StreamReader(filetextName)
             Dim temp As String()
             ' The first two lines of the file are headers. Splitting on spaces and tabs with empty
             ' entries removed lets columns be aligned with any amount of whitespace.
@@ -308,7 +308,7 @@ Partial Class FRM_liningSections
 
                 End If
             Loop
-            read.Dispose()
+            End Using
         Catch ex As Exception
 
         End Try
