@@ -148,9 +148,9 @@ Partial Friend Class FRM_liningSections
         TXT_tfSP.Text = MyBM.tf
         TXT_TwSP.Text = MyBM.tw
         TXT_SxxSP.Text = MyBM.Sxx
-        TXT_SyySP.Text = MyBM.Sxx
+        TXT_SyySP.Text = MyBM.Syy
         TXT_IxxSP.Text = MyBM.Ixx
-        TXT_IyySP.Text = MyBM.Sxx
+        TXT_IyySP.Text = MyBM.Iyy
         TXT_kSP.Text = MyBM.k
         TXT_ZxxSP.Text = MyBM.Zxx
         TXT_ZyySP.Text = MyBM.Zyy
@@ -187,8 +187,8 @@ Partial Friend Class FRM_liningSections
                     CBX_BEAM_TYPE.SelectedIndex = 0
                 End If
             Case 3
-                If CBX_BEAM_TYPE.SelectedIndex <> 1 Then
-                    CBX_BEAM_TYPE.SelectedIndex = 1
+                If CBX_BEAM_TYPE.SelectedIndex <> 3 Then
+                    CBX_BEAM_TYPE.SelectedIndex = 3
                 End If
             Case 2
                 If CBX_BEAM_TYPE.SelectedIndex <> 2 Then
