@@ -411,11 +411,11 @@ Partial Public Class FRM_linings
                         .Diaphragm(0).H = Math.Max(Math.Round(.W * ConvX, 1), .Diaphragm(0).H)
 
                         .S = .S
-                        ' Swater is not set in this case, so it keeps its previous value until the
-                        ' rounding below.
+                        ' Swater follows S, as in the other cases.
                         If .S < 0.3 Then .S = Math.Min(1.5, Math.Round(3.0# * .W, 2))
                         .Spass = .S
                         .Sact = .S
+                        .Swater = .S
                     Case 7 ' 'Combined
                         .S = 1.0#
                         .Sact = 1.0#
