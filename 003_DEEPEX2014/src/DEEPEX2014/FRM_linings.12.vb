@@ -220,7 +220,7 @@ Partial Public Class FRM_linings
                         ' the depth: for example, H 0.4 with Tf 0.5 gives Tf 0.36 before rounding
                         ' to RoundDX.
                         MyW1(nLST).Diaphragm(i).Tf = Math.Round(0.9 * MyW1(nLST).Diaphragm(i).H, Project3D.GeneralInfo.RoundDX)
-                        TXT_Bf.Text = CStr(MyW1(nLST).Diaphragm(i).Tf)
+                        TXT_tf.Text = CStr(MyW1(nLST).Diaphragm(i).Tf)
 
                     End If
                     MyW1(nLST).W = Math.Round(MyW1(nLST).Diaphragm(i).H * Project3D.GeneralInfo.ConvDX, 3)
@@ -247,7 +247,7 @@ Partial Public Class FRM_linings
             If MyW1(nLST).Diaphragm(i).Type = ConcSecType.Tee Or MyW1(nLST).Diaphragm(i).Type = ConcSecType.Double_Tee Then
                 If MyW1(nLST).Diaphragm(i).H < MyW1(nLST).Diaphragm(i).Tf Then
                     MyW1(nLST).Diaphragm(i).Tf = Math.Round(0.9 * MyW1(nLST).Diaphragm(i).H, Project3D.GeneralInfo.RoundDX)
-                    TXT_Bf.Text = CStr(MyW1(nLST).Diaphragm(i).Tf)
+                    TXT_tf.Text = CStr(MyW1(nLST).Diaphragm(i).Tf)
 
                 End If
                 MyW1(nLST).W = Math.Round(MyW1(nLST).Diaphragm(i).H * Project3D.GeneralInfo.ConvDX, 3)
@@ -284,8 +284,9 @@ Partial Public Class FRM_linings
     End Sub
     Private Sub RecalcConcIxx()
         ' This uses the list selection, not nLST. SelectedIndex is -1 when nothing is selected,
-        ' and indexing MyW1 with it throws.
+        ' and then nothing is recomputed.
         Dim crs As Integer = LST.SelectedIndex
+        If crs < 0 Then Exit Sub
         Dim EC As Double = Project3D.Concrete(MyW1(crs).ConcMatIndex).E
         Dim myIxx As Double
         ' ConcreteEffectI is a percentage, so 70 becomes a factor of 0.7.
@@ -347,6 +348,8 @@ Partial Public Class FRM_linings
                 ' If depth is not greater than flange thickness, depth is raised to 110% of it:
                 ' for example, Tf 0.5 gives H 0.55. TXT_D is refreshed below to show this.
                 MyW1(nLST).Diaphragm(i).H = Math.Round(MyW1(nLST).Diaphragm(i).Tf * 1.1, Project3D.GeneralInfo.RoundDX)
+                MyW1(nLST).W = Math.Round(MyW1(nLST).Diaphragm(i).H * Project3D.GeneralInfo.ConvDX, 3)
+                TXT_Dwall.Text = CStr(MyW1(nLST).W)
             End If
         End If
         MyW1(nLST).Diaphragm(i).Update_Section_PropertiesWall(MyW1(nLST).W, MyW1(nLST).S, True, Project3D.GeneralInfo)
