@@ -127,7 +127,7 @@ Partial Public Class FRM_linings
         ' When SelectedIndex is -1, the stored top rebar, bar count and area are left unchanged.
         If d2 >= 0 Then
             MyW1(nLST).Diaphragm(diaph).RStop(0).R = MOD_Concrete.RebarFrom(MOD_Concrete.Rebars, d3)
-            MyW1(nLST).Diaphragm(diaph).RStop(0).N = TXT_NRtop.Text
+            MyW1(nLST).Diaphragm(diaph).RStop(0).N = Int(TXT_NRtop.Text)
             MyW1(nLST).Diaphragm(diaph).RStop(0).Ast = Math.Round(MyW1(nLST).Diaphragm(diaph).RStop(0).R.Ast * MyW1(nLST).Diaphragm(diaph).RStop(0).N, MOD_3D_Project.Project3D.GeneralInfo.RoundA)
             TXT_AsTop.Text = MyW1(nLST).Diaphragm(diaph).RStop(0).Ast
         End If
@@ -266,7 +266,7 @@ Partial Public Class FRM_linings
 
     End Sub
 
-    Private Sub TXT_Swater_Validating(sender As Object, e As CancelEventArgs) Handles TXT_Sact.Validating
+    Private Sub TXT_Swater_Validating(sender As Object, e As CancelEventArgs) Handles TXT_Swater.Validating
 
         Dim myuc As String
         Dim LocSwater As Double
@@ -366,9 +366,10 @@ Partial Public Class FRM_linings
                 If SoldSwall = MyW1(nLST).S Then
                     MyW1(nLST).Sact = MyW1(nLST).S
                 Else
-                    ' Otherwise active spacing is only capped. With Sact 5, a new S of 4 gives 4,
-                    ' while a new S of 10 keeps 5.
+                    ' Otherwise active spacing is capped, and water spacing with it. With Sact 5, a
+                    ' new S of 4 gives 4, while a new S of 10 keeps 5.
                     MyW1(nLST).Sact = Math.Min(MyW1(nLST).S, MyW1(nLST).Sact)
+                    MyW1(nLST).Swater = Math.Min(MyW1(nLST).Swater, MyW1(nLST).Sact)
                 End If
             End If
 
@@ -378,11 +379,11 @@ Partial Public Class FRM_linings
                 If SoldSwall = MyW1(nLST).Spass Then
                     MyW1(nLST).Spass = MyW1(nLST).S
                 Else
-                    ' Passive spacing follows the same cap. Swater is not re-capped against the
-                    ' reduced Sact here.
+                    ' Passive spacing follows the same cap.
                     MyW1(nLST).Spass = Math.Min(MyW1(nLST).S, MyW1(nLST).Spass)
                 End If
             End If
+        End If
 
             If RB_SoldierPile.Checked Or RB_TangentPile.Checked Then
                 'If the Swall gets below Sact, then Sact = Swall 
@@ -392,7 +393,6 @@ Partial Public Class FRM_linings
                 MyW1(nLST).Sact = Math.Min(MyW1(nLST).Sact, MyW1(nLST).S)
 
             End If
-        End If
 
         If RB_DiaphragmWall.Checked Then
 
