@@ -18,6 +18,7 @@ Partial Public Class FRM_linings
         Dim MyVal As Double
         Try
             ValidateNumber(sender)
+            MyVal = TXT_ThreadReduce.Text
             If MyVal < 0 Or MyVal > 100 Then Throw New System.Exception("Value must be between 0 and 100%")
             ' The value is stored only for beam type 1 with the thread-reduction box checked.
             If MyW1(nLST).Beam.Type = 1 Then
@@ -69,6 +70,7 @@ Partial Public Class FRM_linings
         Dim MyVal As Double
         Try
             ValidateNumber(sender)
+            MyVal = TXT_ConcIeffect.Text
             If MyVal < 0 Or MyVal > 100 Then Throw New System.Exception("Value must be between 0 and 100%")
             If MyW1(nLST).Beam.Type = 1 Then
                 MyVal = TXT_ConcIeffect.Text
@@ -107,6 +109,7 @@ Partial Public Class FRM_linings
         Dim MyVal As Double
         Try
             ValidateNumber(sender)
+            MyVal = TXT_ConcIeffect2.Text
             If MyVal < 0 Or MyVal > 100 Then Throw New System.Exception("Value must be between 0 and 100%")
             If MyW1(nLST).Beam.Type = 1 Then
                 MyVal = TXT_ConcIeffect2.Text
@@ -263,7 +266,7 @@ Partial Public Class FRM_linings
         Dim Msg As String
         If UsePlainConc Then
             Msg = "You are changing wall section properties to a plain concrete pile section!!!" & vbCrLf
-            Msg += "This option is useful in simulating single soil mix walls. & " & vbCrLf
+            Msg += "This option is useful in simulating single soil mix walls. " & vbCrLf
             Msg += "Only the tension strength of concrete will be used." & vbCrLf
             Msg += "It is recommended to recalculate section properties." & vbCrLf
             Msg += "Would you like to recalculate section properties?"
@@ -438,9 +441,9 @@ Partial Public Class FRM_linings
                 Try
                     If SP(I).t = 0 Then
                         ' A thickness is derived only when t is 0, and it is written back into SP
-                        ' so later loads reuse it. It is the cube root of 12·I·ConvDX³/Swall. For
+                        ' so later loads reuse it. It is the cube root of 12·I·ConvDX⁴/Swall. For
                         ' example, I=100, ConvDX=1 and Swall=1.2 give 12·100/1.2=1000, so t=10.
-                        tEq = (SP(I).I * 12 * MOD_3D_Project.Project3D.GeneralInfo.ConvDX ^ 3 / Swall) ^ (1.0# / 3)
+                        tEq = (SP(I).I * 12 * MOD_3D_Project.Project3D.GeneralInfo.ConvDX ^ 4 / Swall) ^ (1.0# / 3)
                         SP(I).t = Math.Round(tEq, 4)
                         DT.Item(5, I).Value = SP(I).t
                     Else
