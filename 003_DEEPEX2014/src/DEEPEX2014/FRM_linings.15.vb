@@ -26,7 +26,7 @@ Partial Public Class FRM_linings
             DGR1(1, ii).Value = "0: " & Project3D.UserMat(0).Name
             DGR1(5, ii).Value = 1
             Dim UserI As Double
-            Dim tempDW = CDbl(TXT_Swall.Text)
+            Dim tempDW As Double = 0 : Double.TryParse(TXT_Swall.Text, tempDW)
             ' The value is TXT_Swall times ConvLD to the fourth power over 12. For example, 0.5
             ' with ConvLD = 1 gives 0.0417, stored as 0.042.
             UserI = tempDW * Project3D.GeneralInfo.ConvLD * (Project3D.GeneralInfo.ConvLD ^ 3) / 12 'thick*distance^2/12
@@ -340,13 +340,13 @@ Partial Public Class FRM_linings
             MyW1(nLST).Beam.A += Aconc
             MyW1(nLST).Beam.A = Math.Round(MyW1(nLST).Beam.A, 2)
         End If
-        MyW1(nLST).Beam.rX = Math.Round(Radius_Gyration(MyW1(nLST).Beam.Ixx * Eff + CB.Ixx, MyW1(nLST).Beam.A), Project3D.GeneralInfo.RoundDX)
-        MyW1(nLST).Beam.rY = Math.Round(Radius_Gyration(MyW1(nLST).Beam.Iyy * Eff + CB.Iyy, MyW1(nLST).Beam.A), Project3D.GeneralInfo.RoundDX)
+        MyW1(nLST).Beam.rX = Math.Round(Radius_Gyration((MyW1(nLST).Beam.Ixx - CB.Ixx) * Eff + CB.Ixx, MyW1(nLST).Beam.A), Project3D.GeneralInfo.RoundDX)
+        MyW1(nLST).Beam.rY = Math.Round(Radius_Gyration((MyW1(nLST).Beam.Iyy - CB.Iyy) * Eff + CB.Iyy, MyW1(nLST).Beam.A), Project3D.GeneralInfo.RoundDX)
         MyW1(nLST).Beam.Zxx = Math.Round(PipeZ(D1, T1, Project3D.GeneralInfo.RoundDX) * Eff + CB.Zxx, Project3D.GeneralInfo.RoundSX)
         MyW1(nLST).Beam.Zyy = Math.Round(PipeZ(D1, T1, Project3D.GeneralInfo.RoundDX) * Eff + CB.Zyy, Project3D.GeneralInfo.RoundSX)
         MyW1(nLST).Beam.J = PipeJ(D1, T1, Project3D.GeneralInfo.RoundIX + 1) * Eff + CB.J 'valore approssimato
         MyW1(nLST).Beam.Cw = 1 + CB.Cw
-        MyW1(nLST).Beam.W = MyW1(nLST).Beam.A / 144 * 450 'Ferro kg/m3 = 7800 --> kip/in3
+        MyW1(nLST).Beam.W = MyW1(nLST).Beam.A / 144 * 490 'Ferro kg/m3 = 7800 --> kip/in3
         If Project3D.DesignSections(nDesignSection).MyInfo.UnitSystem >= 2 Then
             MyW1(nLST).Beam.W *= UnitConvert(1).W
             MyW1(nLST).Beam.W = Math.Round(MyW1(nLST).Beam.W, UnitConvert(1).rW)
