@@ -125,7 +125,7 @@ Partial Public Class FRM_linings
                     End If
                     DGV_MultipleReinforcement.Item(WALL_TYPE_SecantPile_UnreinforcedConcrete, r).Value = MyW1(c).Diaphragm(r).Rv.Ast
                 Case 11 'Numeric value of vertical reinforcement
-                    ValidateNumber(Stxt)
+                    ValidateNumberTextInput(Stxt)
                     Tempd = CDbl(Stxt)
                     ' A zero or negative area clears the stored area and sets the presence flag in
                     ' column 9 to 0. A positive area sets the flag to 1.
@@ -135,6 +135,7 @@ Partial Public Class FRM_linings
                         DGV_MultipleReinforcement.Item(WALL_TYPE_SecantPile_UnreinforcedConcrete, r).Value = 0
                         DGV_MultipleReinforcement.Item(9, r).Value = 0
                     Else
+                        MyW1(c).Diaphragm(r).Rv.Ast = Tempd
                         DGV_MultipleReinforcement.Item(9, r).Value = 1
                     End If
                 Case 12 'sh
@@ -169,7 +170,7 @@ Partial Public Class FRM_linings
     ''' single-layer boxes, so both views show the same section.
     ''' </summary>
     Private Sub DGR_MultiR_Validated(sender As Object, e As EventArgs) Handles DGV_MultipleReinforcement.Validated
-        nLST = LST.SelectedIndex
+        nLST = Max(LST.SelectedIndex, 0)
         TXT_AsBot.Text = MyW1(nLST).Diaphragm(0).RSbot(0).Ast
         TXT_AsTop.Text = MyW1(nLST).Diaphragm(0).RStop(0).Ast
         TXT_Ctop.Text = MyW1(nLST).Diaphragm(0).RStop(0).C
