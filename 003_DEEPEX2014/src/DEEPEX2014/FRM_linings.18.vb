@@ -160,8 +160,8 @@ Partial Public Class FRM_linings
             Sact = MyW1(nLST).Beam.bf * Project3D.GeneralInfo.ConvDX
             If MyW1(nLST).Beam.Type = 1 Then Sact = MyW1(nLST).Beam.D * Project3D.GeneralInfo.ConvDX
             If MyW1(nLST).Beam.Type = 3 Then
-                Sact = MyW1(nLST).Beam.bf
-                If MyW1(nLST).UseDoubleChannel Then Sact *= 2 + (MyW1(nLST).ChannelOffset * Project3D.GeneralInfo.ConvDX)
+                Sact = MyW1(nLST).Beam.bf * Project3D.GeneralInfo.ConvDX
+                If MyW1(nLST).UseDoubleChannel Then Sact = (2 * MyW1(nLST).Beam.bf + MyW1(nLST).ChannelOffset) * Project3D.GeneralInfo.ConvDX
             End If
             MyW1(nLST).Swater = Math.Round(Sact, 2)
         Else
