@@ -253,7 +253,7 @@ L0:
     ''' This only checks that the text is a positive number. Cancelling keeps focus in the box and
     ''' shows the message beside it.
     ''' </summary>
-    Private Sub TXT_CMB_V_Validating(sender As Object, e As CancelEventArgs) Handles TXT_CMB_A.Validating, TXT_CMB_Sxx.Validating, TXT_CMB_Ixx.Validating, TXT_CMB_Sxx1.Validating, TXT_CMB_Sxx2.Validating, TXT_CMV_V3.Validating, TXT_CMB_V2.Validating, TXT_CMB_V1.Validating, TXT_CMB_v.Validating, TXT_CMB_vB3.Validating, TXT_CMB_vB2.Validating, TXT_CMB_vB.Validating
+    Private Sub TXT_CMB_V_Validating(sender As Object, e As CancelEventArgs) Handles TXT_CMB_A.Validating, TXT_CMB_Sxx.Validating, TXT_CMB_Ixx.Validating, TXT_CMB_Sxx1.Validating, TXT_CMB_Sxx2.Validating, TXT_CMV_V3.Validating, TXT_CMB_V2.Validating, TXT_CMB_V1.Validating, TXT_CMB_v.Validating, TXT_CMB_vB3.Validating, TXT_CMB_vB2.Validating, TXT_CMB_vB1.Validating, TXT_CMB_vB.Validating
         Try
             ValidatePositiveNumber(sender.text)
         Catch ex As Exception
@@ -278,11 +278,12 @@ L0:
             ' overwrites an existing file.
             Dim nFile As Integer = 189
 
-            ' From here on, errors are ignored, so a failed write shows no message.
+            ' Errors before the file is opened are ignored. A failed open or write shows a message.
             On Error Resume Next
             ' The "~" separator must match the one passed to WallFromDatabase when loading.
             Dim s As String = WallToDatabase(MyW1(n), MyVersion, Project3D.GeneralInfo, "~")
             FileClose(nFile)
+            On Error GoTo L_SaveFailed
             FileOpen(nFile, sd.FileName, OpenMode.Output)
 
             PrintLine(nFile, s)
@@ -290,6 +291,9 @@ L0:
 
 
         End If
+        Exit Sub
+L_SaveFailed:
+        If LangNumber <> 1 Then MsgBox("Wall section could not be saved: " & Err.Description, MsgBoxStyle.OkOnly, MyProgName & ":  Note") Else MsgBox("Paratia non salvata: " & Err.Description, MsgBoxStyle.OkOnly, MyProgName & ":  Note")
 
     End Sub
 
