@@ -62,6 +62,7 @@ Partial Public Class FRM_linings
         Dim ind As Integer
         Dim nv As Double
         ind = LST.SelectedIndex
+        If ind < 0 Then Exit Sub
         nv = SetPassiveWallSpacing_CN_CODE(MyW1(ind), Project3D.GeneralInfo)
         ' Stored rounded to 3 decimals, e.g. 1.23456 becomes 1.235, and the box shows the rounded
         ' value.
@@ -237,6 +238,7 @@ Partial Public Class FRM_linings
         Dim iw As Integer = LST.SelectedIndex
         If iw < 0 Then Exit Sub
 
+        If CBX_MAT_TYPE_PRESTRESS.SelectedIndex < 0 Then Exit Sub
         Dim i As Integer = MyW1(iw).Diaphragm(0).PRS.PrestressStrands.Count
         Dim PS As New ReinforcementLayer
         PS.R = MOD_PrestressedReinforcement.PrestressedReinforcements(CBX_MAT_TYPE_PRESTRESS.SelectedIndex).R
@@ -275,7 +277,14 @@ Partial Public Class FRM_linings
 
         ' The grid is refilled from the strand list after removal, so the remaining rows are
         ' renumbered Group 1, 2, … without gaps.
-        MyW1(iw).Diaphragm(0).PRS.PrestressStrands.RemoveAt(DGV_PrestressedBars.CurrentRow.Index)
+        Dim ir As Integer = DGV_PrestressedBars.Rows.Count
+        For j As Integer = 0 To DGV_PrestressedBars.Rows.Count - 1
+            If DGV_PrestressedBars.Item(0, j).Value <> "Group " & j + 1 Then
+                ir = j
+                Exit For
+            End If
+        Next j
+        MyW1(iw).Diaphragm(0).PRS.PrestressStrands.RemoveAt(ir)
         UpdatePrestressUserGrid(MyW1(iw).Diaphragm(0), DGV_PrestressedBars)
         Me.Invalidate()
     End Sub
