@@ -124,6 +124,8 @@ Partial Public Class FRM_linings
             RB_SecantPile.Enabled = False
             RB_TangentPile.Enabled = False
             RB_SheetPile.Enabled = False
+            RB_SPTCWall.Enabled = False
+            RB_CombinedWall.Enabled = False
             RB_RT_Wall.Checked = True
         Else
             RB_RT_Wall.Enabled = False
