@@ -161,7 +161,6 @@ Partial Public Class FRM_linings
                 W1.Diaphragm(j).Tf = CDbl(TXT_tf.Text)
                 W1.Diaphragm(j).Tw = CDbl(TXT_Bw.Text)
 
-                If W1.Diaphragm(j).Type = 0 Then W1.Diaphragm(j).Tw = W1.Diaphragm(j).Bf
                 W1.Diaphragm(j).TreatAsSlab = CHK_TreatAsSlab.Checked
 
             Catch ex As Exception
@@ -179,6 +178,7 @@ Partial Public Class FRM_linings
                     Case 30
                         W1.Diaphragm(j).Type = 2
                 End Select
+                If W1.Diaphragm(j).Type = 0 Then W1.Diaphragm(j).Tw = W1.Diaphragm(j).Bf
                 W1.Diaphragm(j).MyColor = Drawing.Color.LightGray
             Catch ex As Exception
 
@@ -297,9 +297,8 @@ Partial Public Class FRM_linings
                             k = 0
                         End Try
                         W1.UserBeams(i).UserMatIndex = Min(k, P3.UserMat.GetUpperBound(0))
-                        ' An index past the material table throws here. The outer handler then
-                        ' replaces all zones with the single default zone.
-                        W1.UserBeams(i).E = P3.UserMat(k).E
+                        ' An index past the material table uses the last material in the table.
+                        W1.UserBeams(i).E = P3.UserMat(W1.UserBeams(i).UserMatIndex).E
                         W1.UserBeams(i).I = CDbl(DGR1.Item(2, i).Value)
                         '---End Conditions
                         k = 0
