@@ -66,11 +66,6 @@ Partial Public Class FRM_linings
                 Dim MyDES As String = sender.text
 
                 SectionGetSheet(MyDES, sender)
-                If CHK_AutoDimension.Checked And Not InitVals Then
-                    ' nLST was set from LST by SectionGetSheet just above, so this acts on the
-                    ' selected wall.
-                    AutoDimensionWall(MyW1(nLST).WallType, MyW1(nLST), AskAutoDimensionSpacingB)
-                End If
             Catch ex As Exception
             End Try
         End If
@@ -84,7 +79,7 @@ Partial Public Class FRM_linings
         TXT_IxxSheet.Text = MyST.Ixx
         TXT_SxxSheet.Text = MyST.Sxx
         TXT_AlphaSheet.Text = MyST.Alpha
-        Dim Myinfo As String = "MANUFACTURER: " & MyST.Manufacturer & ", " & MyST.Country & MyST.Country & ", SHAPE: " & MyST.Shape & vbNewLine
+        Dim Myinfo As String = "MANUFACTURER: " & MyST.Manufacturer & ", " & MyST.Country & ", SHAPE: " & MyST.Shape & vbNewLine
         Myinfo &= "HOT/COLD ROLLED: " & MyST.HotRolled
         TXT_SheetInfo.Text = Myinfo
         TXT_SheetInterlock.Text = MyST.Interlock
@@ -101,7 +96,7 @@ Partial Public Class FRM_linings
         TXT_BSheetBase_tf.Text = MyST.MyBaseSheet.Tf
         TXT_BSheetBase_tw.Text = MyST.MyBaseSheet.Tw
         TXT_BSheetBase_alpha.Text = MyST.MyBaseSheet.Alpha
-        Dim info As String = "MANUFACTURER: " & MyST.MyBaseSheet.Manufacturer & ", " & MyST.MyBaseSheet.Country & MyST.MyBaseSheet.Country
+        Dim info As String = "MANUFACTURER: " & MyST.MyBaseSheet.Manufacturer & ", " & MyST.MyBaseSheet.Country
         info &= ", SHAPE: " & MyST.MyBaseSheet.Shape & vbCrLf
         info &= "HOT/COLD ROLLED: " & MyST.MyBaseSheet.HotRolled
         Label134.Text = info
