@@ -441,7 +441,7 @@ Public Class FRM_matChange
                 ' Changes whose stage falls outside 0..nSTAGES are left out of the tree.
                 If nSTAGES >= M(i).ActStage And M(i).ActStage >= 0 Then
                     ' Enew 4030.123456 is shown as "Enew= 4030.1235".
-                    s = "i: " & M(i).ID & " Enew= " & CStr(Math.Round(M(i).Enew, 4))
+                    s = CStr(i) & ": " & M(i).ID & " Enew= " & CStr(Math.Round(M(i).Enew, 4))
                     T.Nodes(0).Nodes(M(i).ActStage).Nodes.Add(s)
                     k = T.Nodes(0).Nodes(M(i).ActStage).Nodes.Count - 1
                     ' The tag is the change's index in M. TREE_AfterSelect uses it to select the
@@ -575,11 +575,11 @@ Public Class FRM_matChange
         End Try
     End Sub
 
-    Private Sub TREE_AfterSelect(sender As Object, e As EventArgs) Handles TREE.Click
+    Private Sub TREE_AfterSelect(sender As Object, e As TreeNodeMouseClickEventArgs) Handles TREE.NodeMouseClick
         Try
             Dim Level, I, J As Integer
-            Level = Me.TREE.SelectedNode.Level
-            I = Me.TREE.SelectedNode.Tag
+            Level = e.Node.Level
+            I = e.Node.Tag
             J = Me.LST.SelectedIndex
             ' Skips reselecting, so the editors are not reloaded for the change already shown.
             If J = I Then Exit Sub
