@@ -104,8 +104,8 @@ Public Class FRM_timeDomainResults
     End Sub
 
     ''' <summary>
-    ''' yv must have at least xv.Count entries. Any exception is swallowed after clearCurves, so the
-    ''' graph is left empty.
+    ''' yv must have at least xv.Count entries. Any exception after clearCurves is shown in a message
+    ''' box, and the graph is left empty.
     ''' </summary>
     Friend Sub drawPoints(ByRef xv As List(Of Double), ByRef yv As List(Of Double), ByRef AxisYtitle As String)
         Try
@@ -121,7 +121,7 @@ Public Class FRM_timeDomainResults
             CVP_Results.addCurve(New correlationControl.GraphCurve("Time History", Color.Black, xval, yval))
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
