@@ -149,6 +149,9 @@ Public Class FRM_timeHistories
 
             End If
         Next
+        If LST_Records.SelectedIndex > -1 Then
+            FormToRecord(timehistoryMultiplierTemp(LST_Records.SelectedIndex))
+        End If
         drawPoints()
     End Sub
     Private Sub DGV_data_Keyup(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DGV_data.KeyUp
@@ -285,7 +288,7 @@ Public Class FRM_timeHistories
         If dialog.ShowDialog() <> DialogResult.OK Then Exit Sub
         Dim mlist As New List(Of Double)
         Dim dt As Double = 0
-        Dim reader As New System.IO.StreamReader(dialog.FileName)
+        Using reader As New System.IO.StreamReader(dialog.FileName)
         Dim line As String()
         Dim num_line As Integer = 1
         While Not reader.EndOfStream
@@ -316,7 +319,7 @@ Public Class FRM_timeHistories
 
             num_line += 1
         End While
-        reader.Dispose()
+        End Using
         If mlist.Count > 0 Then adAlistvalues(mlist, dt)
 
 
