@@ -281,10 +281,10 @@ Public Partial Class RCsolver
                         Vu = MyCE.Load_Min(2).Vyy
                 End Select
             Case ConcreteElementType.Column
-                ' Math.Max compares signed values. For round columns the value is replaced by the
+                ' Math.Max compares magnitudes. For round columns the value is replaced by the
                 ' resultant; for example, Vxx 30 and Vyy 40 give 50. The round-column test looks
                 ' only at Sections(0).
-                Vu = Math.Max(MyCE.Load_Max(1).Vxx, MyCE.Load_Max(1).Vyy)
+                Vu = Math.Max(Math.Abs(MyCE.Load_Max(1).Vxx), Math.Abs(MyCE.Load_Max(1).Vyy))
 
 
                 If MyCE.Sections(0).Type = ConcreteSectionType.RoundColumn Then
@@ -308,7 +308,7 @@ Public Partial Class RCsolver
                 End Select
             Case ConcreteElementType.Column
 
-                Vu = Math.Max(MyCE.Load_Max(1).Vxx, MyCE.Load_Max(1).Vyy)
+                Vu = Math.Max(Math.Abs(MyCE.Load_Max(1).Vxx), Math.Abs(MyCE.Load_Max(1).Vyy))
         End Select
         Return Vu
     End Function
