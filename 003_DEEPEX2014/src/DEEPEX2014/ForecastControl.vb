@@ -77,6 +77,7 @@ Public Class ForecastControl
             End If
         End If
         AI_Loader.Hide()
+        AI_Loader.Dispose()
     End Sub
     Public Sub ForecastDesignSection2D(ByRef DS As DesignSection)
 
