@@ -374,15 +374,15 @@ FoundStart:
             If nulldata <> i Then
                 If ExistingMeasuredData(i) = True Then
 
-                    ' Because nulldata now equals i, the Checkpredict call below passes this
-                    ' stage's own analysis twice together with its own measurements.
-                    nulldata = i
+                    ' The Checkpredict call below forecasts this stage from the previous measured
+                    ' stage; nulldata then moves on to this stage.
 
                     If Project3D.ForecastOptions.Checkpredict Then
                         PredictionMeasured.Add(GRU.RunGru(NumericalData(nulldata).ToList(), NumericalData(i).ToList(), MeasuredData(nulldata).ToList, LoadingScreen).ToArray)
                     Else
                         PredictionMeasured.Add(GRU.RunGru(NumericalData(i).ToList(), MeasuredData(i).ToList(), NumericalData(i).ToList, LoadingScreen).ToArray)
                     End If
+                    nulldata = i
                 Else
                     ' For an unmeasured stage, the inputs are the reference stage's analysis, this
                     ' stage's analysis and the reference stage's measurements.
@@ -627,7 +627,7 @@ FoundStart:
         Dim NumericDatainput As List(Of Double)
         Dim NumericalDataoutput As List(Of Double)
         Dim MeasuredDataInput As List(Of Double)
-        If counted = 0 Then
+        If counted = 0 OrElse Not ExistingMeasuredData(0) Then
             ' These failures show a message box and leave Return_Message empty, so the caller
             ' receives an empty string.
             MsgBox("Inclinometer data is either missing or has been entered incorrectly. Please ensure the data is correctly entered and try again.")
