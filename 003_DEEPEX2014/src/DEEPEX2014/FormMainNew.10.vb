@@ -139,7 +139,7 @@ Partial Public Class FormMainNew
                                                 Exit Do
                                             End If
                                             PointSelectX(2) = xVal
-                                            PointSelectY(2) = zVal
+                                            PointSelectY(2) = yVal
                                             ' Calculated results from the current stage are reset
                                             ' before the surcharge changes the model.
                                             MOD_DeepCalculator.ResetCalculated(MOD_3D_Project.Project3D.DesignSections(nParent).Staging(0).S, nStage, True)
@@ -182,6 +182,7 @@ Partial Public Class FormMainNew
                                                 Exit Do
                                             End Try
                                         End If
+                                        ClickIs = 0
                                     End If
                                 End If
                             End If
@@ -249,6 +250,7 @@ Partial Public Class FormMainNew
                                             MOD_DesignSections.ExamineAllLinks(nParent, MOD_3D_Project.Project3D.DesignSections)
                                             Exit Do
                                         End If
+                                        ClickIs = 0
                                     End If
                                 End If
                             End If
@@ -682,6 +684,7 @@ Partial Public Class FormMainNew
                                             If CBool(inputForm.getValue()) Then
                                                 spacing = CDbl(inputForm.getValue())
                                             End If
+                                            inputForm.Dispose()
                                             ' Xcur here is the second entry's X, which sets where
                                             ' the group ends.
                                             MOD_DeepCommandCenter.DeepCommandCenter.AddNewStoneColumnGroup(MOD_3D_Project.Project3D.DesignSections(nParent), PointSelectX(1), PointSelectY(1), Zcur, nStage, True, spacing, Xcur)
