@@ -313,9 +313,9 @@ Partial Public Class FormMainNew
                                         MaxWallPressureY = ds.ReturnActiveWallTop(ds.Staging(1).MyWall, stage_idx, 1, True)
                                         MinWallPressureY = ds.ReturnActiveWallBottom(ds.Staging(1).MyWall, stage_idx, 1, True)
                                 End Select
-                                ' This check uses the first wall's Top and Top - L, whatever
-                                ' WallIndex is.
-                                If Zcur <= ds.Staging(0).MyWall.Top And Zcur >= ds.Staging(0).MyWall.Top - ds.Staging(0).MyWall.L Then
+                                ' This check uses the active range of the wall given by
+                                ' WallIndex.
+                                If Zcur <= MaxWallPressureY And Zcur >= MinWallPressureY Then
                                     For iDS = 0 To ds.Staging(0).S.Count - 1
                                         ds.Surcharges(SEL_i).SetZ(SEL_j, Zcur, stage_idx)
                                     Next
@@ -532,6 +532,7 @@ Partial Public Class FormMainNew
                         MyBackUp.BackUpProject(Project3D, 1, DesignSection.ListOfLinkedDS(Project3D.DesignSections, DSpar))
                         If ds.Water(0, stage_idx).UseCustomSurface Then
                             tempSurfaceLine.Copy(tempSurfaceLine, ds.Water(0, stage_idx).CustomSurface)
+                            bb = True
                         Else
                             Select Case SEL_j
                                 Case -1
