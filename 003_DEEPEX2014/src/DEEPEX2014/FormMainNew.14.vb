@@ -249,7 +249,7 @@ Partial Public Class FormMainNew
                                                             Case UnitsType.Imperial
                                                                 r &= " R= " & Math.Round(P3.DesignSections(SectionCur).Supports(c).Fx(nStage), 1) & " k = " & Math.Round(P3.DesignSections(SectionCur).Supports(c).Fx(nStage) / P3.DesignSections(SectionCur).Supports(c).S, 2) & " klf"
                                                             Case UnitsType.SI
-                                                                r &= " R= " & Math.Round(P3.DesignSections(SectionCur).Supports(c).Fx(nStage), 1) & " kN = " & Math.Round(P3.DesignSections(SectionCur).Supports(c).Fx(nStage) / P3.DesignSections(SectionCur).Supports(c).S, 2) & " kN"
+                                                                r &= " R= " & Math.Round(P3.DesignSections(SectionCur).Supports(c).Fx(nStage), 1) & " kN = " & Math.Round(P3.DesignSections(SectionCur).Supports(c).Fx(nStage) / P3.DesignSections(SectionCur).Supports(c).S, 2) & " kN/m"
                                                         End Select
                                                     Catch ex As Exception
 
@@ -706,7 +706,7 @@ Partial Public Class FormMainNew
                                                                 ' edit.
                                                                 If SectionIndex < 0 Then
                                                                     MsgBox("LAUNCH FORM FOR FE SECTIONS")
-                                                                    Dim frm As New FRM_EditSurfaceLine(P3.DesignSections(SectionCur).LayerLines(VC(0)), P3.DesignSections(SectionCur), SectionCur, nStage)
+                                                                    Dim frm As New FRM_EditSurfaceLine(P3.DesignSections(SectionCur).FEM_sectionLines(b).myline, P3.DesignSections(SectionCur), SectionCur, nStage)
                                                                     GoTo skiphere
                                                                 Else
                                                                     i = SectionIndex
@@ -963,8 +963,8 @@ Partial Public Class FormMainNew
                                                                         c = DetectSlopeSurfacePixel(P3.DesignSections(SectionCur).Staging(0).S(nStage).CircSurface,
                                                                             MouseCur.X, MouseCur.Y,
                                                                             SelectedItemChanged)
-                                                                        If UserDoubleClick And ButtonIsLeft Then
-                                                                            If P3.DesignSections(SectionCur).Staging(0).S(nStage).SlopeSur.Slices(c).WallIndex >= 0 And P3.DesignSections(SectionCur).Staging(0).S(nStage).SlopeSur.Slices(c).WallIntersected Then
+                                                                        If c >= 0 And UserDoubleClick And ButtonIsLeft Then
+                                                                            If P3.DesignSections(SectionCur).Staging(0).S(nStage).CircSurface.Slices(c).WallIndex >= 0 And P3.DesignSections(SectionCur).Staging(0).S(nStage).CircSurface.Slices(c).WallIntersected Then
                                                                                 r = "Slice coincides with wall. Would you like to edit the wall?"
                                                                                 Show_Slice_Results = MsgBox(r, vbYesNo, "Option: View slice or wall?") = vbYes
                                                                                 If Show_Slice_Results Then
@@ -990,8 +990,8 @@ Partial Public Class FormMainNew
                                                                         c = DetectSlopeSurfacePixel(P3.DesignSections(SectionCur).StagesR(nStage).CircSurface,
                                                                             MouseCur.X, MouseCur.Y,
                                                                             SelectedItemChanged)
-                                                                        If UserDoubleClick And ButtonIsLeft Then
-                                                                            If P3.DesignSections(SectionCur).StagesR(nStage).SlopeSur.Slices(c).WallIndex >= 0 And P3.DesignSections(SectionCur).StagesR(nStage).SlopeSur.Slices(c).WallIntersected Then
+                                                                        If c >= 0 And UserDoubleClick And ButtonIsLeft Then
+                                                                            If P3.DesignSections(SectionCur).StagesR(nStage).CircSurface.Slices(c).WallIndex >= 0 And P3.DesignSections(SectionCur).StagesR(nStage).CircSurface.Slices(c).WallIntersected Then
                                                                                 r = "Slice coincides with wall. Would you like to edit the wall?"
                                                                                 Show_Slice_Results = MsgBox(r, vbYesNo, "Option: View slice or wall?") = vbYes
                                                                                 If Show_Slice_Results Then
@@ -1160,12 +1160,12 @@ BoringsandStuff:
 
                                                     Else
                                                         c = DetectBoringPixel(P3.Borings(P3.DesignSections(SectionCur).BoringIndex), P3.DesignSections(SectionCur).BoringIndex, MouseCur.X, MouseCur.Y, SelectedItemChanged)
-                                                        ' Only results of 1 and above are reported. A result
-                                                        ' of 0 matches neither case, and the search
+                                                        ' Results of 0 and above are reported. A result
+                                                        ' of -1 is a miss, and the search
                                                         ' continues.
                                                         Select Case c
                                                             Case -1
-                                                            Case Is >= 1
+                                                            Case Is >= 0
                                                                 r = "Boring ID: " & c & ", " & P3.Borings(c).Name
                                                                 If ButtonIsRight Then
                                                                     CurrentBoring = c
@@ -1184,7 +1184,7 @@ BoringsandStuff:
                                                                     ' from ending the click handling.
                                                                     Try
                                                                         frmLayers.Left = CInt(MouseCur.X - frmLayers.Width / 2)
-                                                                        frmLayers.Top = CInt(MouseCur.X - frmLayers.Height / 2)
+                                                                        frmLayers.Top = CInt(MouseCur.Y - frmLayers.Height / 2)
                                                                     Catch ex As Exception
                                                                     End Try
                                                                     UpdateGenTreeNow = True
