@@ -39,10 +39,12 @@ Partial Public Class FormMainNew
         Index = MOD_DetectItems.DetectStagePointL(P3.DesignSections(nSection).Staging(0).S(nStage), Xcur, Zcur, P3.DesignSections(nSection))
         If Index >= 0 Then
             MyString = "Surface point L:" & Index
+            IsDetected = True
         Else
             Index = MOD_DetectItems.DetectStagePointR(P3.DesignSections(nSection).Staging(0).S(nStage), Xcur, Zcur, P3.DesignSections(nSection))
             If Index >= 0 Then
                 MyString = "Surface point R:" & Index
+                IsDetected = True
             Else
 
                 ' Only reached when both surface lookups have missed, with the same call as the
@@ -51,6 +53,7 @@ Partial Public Class FormMainNew
                     Index = MOD_DetectItems.DetectStagePointR(P3.DesignSections(nSection).Staging(0).S(nStage), Xcur, Zcur, P3.DesignSections(nSection))
                     If Index >= 0 Then
                         MyString = "Right wall Surface point R:" & Index
+                        IsDetected = True
                         GoTo SkipRestofTooltips
                     End If
                 End If
@@ -60,6 +63,7 @@ Partial Public Class FormMainNew
                 Index = MOD_HeelBlocks.DetectHeelBlocksPixel(P3.DesignSections(nSection), MouseCur.X, MouseCur.Y, IsHeelBlockPicked)
                 If Index >= 0 Then
                     MyString = "Heelblock " & Index & ": " & P3.DesignSections(nSection).HeelBlocks(Index).Name
+                    IsDetected = True
                 Else
 
                     ' Support results such as reaction, capacity and stress check exist only for a
