@@ -30,10 +30,10 @@ Partial Public Class FormMainNew
                     ' The range runs from stage 0 to the parent's Nstages.
                     ActivateSupportForStages(.DesignSections(DSParent).Supports(CurrentSupport), True, False, 0, .DesignSections(DSParent).Nstages, .DesignSections(DSParent).Nstages)
                 ElseIf CurrentSupportElement >= 0 Then
-                    ' A support element is switched from the current stage up to the parent's
-                    ' stage count, not from stage 0. So "all stages" for an element leaves earlier
-                    ' stages as they were.
-                    .DesignSections(DSParent).SupportElements(CurrentSupportElement).SetActive(.DesignSections(nSectionCur).StageCur, .DesignSections(DSParent).Nstages, True)
+                    ' A support element is switched from stage 0 up to the parent's
+                    ' stage count. So "all stages" for an element covers every stage,
+                    ' as for a support.
+                    .DesignSections(DSParent).SupportElements(CurrentSupportElement).SetActive(0, .DesignSections(DSParent).Nstages, True)
                 End If
                 ' Any change to a support's active stages clears the calculated flag, so earlier
                 ' results are not treated as current.
@@ -57,7 +57,7 @@ Partial Public Class FormMainNew
                 If CurrentSupportElement < 0 And CurrentSupport >= 0 Then
                     ActivateSupportForStages(.DesignSections(DSParent).Supports(CurrentSupport), False, False, 0, .DesignSections(DSParent).Nstages, .DesignSections(DSParent).Nstages)
                 ElseIf CurrentSupportElement >= 0 Then
-                    .DesignSections(DSParent).SupportElements(CurrentSupportElement).SetActive(.DesignSections(nSectionCur).StageCur, .DesignSections(DSParent).Nstages, False)
+                    .DesignSections(DSParent).SupportElements(CurrentSupportElement).SetActive(0, .DesignSections(DSParent).Nstages, False)
                 End If
                 IsCalculated = False
                 ExamineAllLinks(DSParent, .DesignSections)
