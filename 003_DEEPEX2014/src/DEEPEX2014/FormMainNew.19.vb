@@ -134,6 +134,8 @@ Partial Public Class FormMainNew
 
         Catch myerror As Exception
             MsgBox(myerror.ToString)
+        Finally
+            myGraphics.Dispose()
         End Try
 
     End Sub
@@ -266,6 +268,17 @@ Partial Public Class FormMainNew
         Dim nparent As Integer = GetMyDSparent(thetheProject3D.DesignSections, nSectionCur)
         MyBackUp.BackUpProject(thetheProject3D, 1, nparent)
         Dim myNewForm As FRM_LEVEL = New FRM_LEVEL(thetheProject3D.DesignSections(nSectionCur).StageCur, 2, 0, nparent)
+        Try
+            myNewForm.Dispose()
+        Catch ex As Exception
+
+        End Try
+        Try
+            Recheck_Stages(thetheProject3D.DesignSections(nparent).ProjectInfo, thetheProject3D.DesignSections(nparent), Project3D)
+        Catch ex As Exception
+
+        End Try
+        ExamineAllLinks(nparent, thetheProject3D.DesignSections)
 
         UpdateGenTreeNow = True
         UpdateTreeItem = 0
