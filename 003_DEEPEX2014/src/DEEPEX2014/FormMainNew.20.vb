@@ -103,11 +103,12 @@ Namespace DEEPEX2014
                 ' With copy set to True the data stays on the clipboard after the application
                 ' exits, so the bitmap can be disposed right after.
                 Clipboard.SetDataObject(aImage, True)
-                aGraphic.Dispose()
-                aImage.Dispose()
 
             Catch ex As Exception
                 MsgBox(ex.ToString)
+            Finally
+                aGraphic.Dispose()
+                aImage.Dispose()
             End Try
 
         End Sub
@@ -464,7 +465,7 @@ AddTabs:
 
             If ModMain.LangNumber = 1 Then
                 str2 = ModMain.MyProgName + ": Avviso. Fase da eliminare"
-                str = "Quest'azione rimuoverà la fase corrente " + CStr(p.DesignSections(nSectionCur).StageCur) + ", " + p.DesignSections(ModMain.nDesignSection).Stages(p.DesignSections(nSectionCur).StageCur).Name + vbCrLf + "Vuoi proseguire?"
+                str = "Quest'azione rimuoverà la fase corrente " + CStr(p.DesignSections(nSectionCur).StageCur) + ", " + p.DesignSections(nSectionCur).Stages(p.DesignSections(nSectionCur).StageCur).Name + vbCrLf + "Vuoi proseguire?"
             End If
             Ris = MsgBox(str, MsgBoxStyle.YesNo, str2)
 
