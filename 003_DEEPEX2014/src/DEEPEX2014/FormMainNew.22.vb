@@ -608,6 +608,7 @@ Partial Public Class FormMainNew
             .DashStyle = Drawing2D.DashStyle.DashDot
           }
           Call tempSurfaceLine.Draw(g, Xo, Yo, MyG, MyPenLine)
+          MyPenLine.Dispose()
 
         Case 7
           Dim MyPenLine As New Pen(Brushes.DarkCyan) With {
@@ -616,6 +617,7 @@ Partial Public Class FormMainNew
           }
 
           Call tempSurfaceLine.Draw(g, Xo, Yo, MyG, MyPenLine)
+          MyPenLine.Dispose()
 
       End Select
     End If
