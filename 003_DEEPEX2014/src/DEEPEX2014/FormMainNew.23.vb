@@ -323,7 +323,7 @@ Partial Public Class FormMainNew
                 If Xcur <= DS.Staging(0).MyWall.X Then
                     p4 = Y_Surface(MyN, Xcur, DS.Staging(0).S(MyN), DS.Staging(0).MyWall, P3, False)
                 Else
-                    p4 = Y_Surface(MyN, Xcur, DS.Staging(1).S(MyN), DS.Staging(0).MyWall, P3, False)
+                    p4 = Y_Surface(MyN, Xcur, DS.Staging(1).S(MyN), DS.Staging(1).MyWall, P3, False)
                 End If
             End If
             tempFooting.z(MyN) = p4
@@ -394,8 +394,8 @@ Partial Public Class FormMainNew
                             tempSurfaceLine.PT(0).Y = DS.Water(0, MyN).Z
                             tempSurfaceLine.PT(1).Y = tempSurfaceLine.PT(0).Y
                         Case 0
-                            ' This case reuses the existing PT array, so PT must already hold two
-                            ' points. Otherwise the error exit is taken.
+                            ' This case sizes PT to two points before filling it.
+                            ReDim tempSurfaceLine.PT(1)
                             tempSurfaceLine.PT(0).X = DS.Staging(0).S(0).SurfaceR(0).X
                             tempSurfaceLine.PT(1).X = DS.Staging(0).S(0).SurfaceR(DS.Staging(0).S(0).SurfaceR.GetUpperBound(0)).X
                             tempSurfaceLine.PT(0).Y = DS.Water(0, MyN).Zexc
