@@ -25,6 +25,8 @@ Namespace DEEPEX2014
 Partial Public Class FormMainNew
     Inherits System.Windows.Forms.UserControl
 
+    Private myBufferTarget As Graphics
+
     Private Sub Form_Paint(ByVal sender As Object, ByVal pe As PaintEventArgs) Handles Me.Paint
 
         ' The reset request is used once: clicks are cleared and the flag is lowered.
@@ -53,12 +55,13 @@ Partial Public Class FormMainNew
         Try
             DrawRoutines123()
         Catch ex5 As Exception
-            ' Any drawing exception during a resize disposes the whole control.
-            Me.Dispose()
+            ' Any drawing exception during a resize is ignored; the next paint draws again.
         End Try
 
     End Sub
     Private Sub DrawRoutines123()
+
+        Dim bufferTarget As Graphics = Nothing
 
         Try
 
@@ -66,10 +69,16 @@ Partial Public Class FormMainNew
 
             ' A new buffer covering the display rectangle is allocated on each repaint. If
             ' allocation fails, myBuffer keeps the previous buffer, or Nothing on the first call.
-            myBuffer = currentContext.Allocate(Me.CreateGraphics(), Me.DisplayRectangle)
+            bufferTarget = Me.CreateGraphics()
+            Dim newBuffer As BufferedGraphics = currentContext.Allocate(bufferTarget, Me.DisplayRectangle)
+            If myBuffer IsNot Nothing Then myBuffer.Dispose()
+            If myBufferTarget IsNot Nothing Then myBufferTarget.Dispose()
+            myBuffer = newBuffer
+            myBufferTarget = bufferTarget
 
         Catch ex As Exception
-
+            If bufferTarget IsNot Nothing AndAlso bufferTarget IsNot myBufferTarget Then bufferTarget.Dispose()
+            If myBuffer Is Nothing Then Exit Sub
         End Try
 
         ' Render to your Graphics object by using the following Graphics object. 
