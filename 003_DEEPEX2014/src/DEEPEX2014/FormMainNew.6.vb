@@ -86,7 +86,7 @@ Partial Public Class FormMainNew
         End If
         If P3.DesignSections(nSection).STAT_Use Then
 
-            If P3.DesignSections(nSection).Staging(0).S(nStageDisplay).IsCalculated Then
+            If P3.DesignSections(nSection).Staging(0).S(P3.DesignSections(nSection).StageCur).IsCalculated Then
                 MNU_Rstat1.Visible = True
                 MNU_STAT_WALL_RES.Visible = True
             Else
@@ -325,7 +325,7 @@ Partial Public Class FormMainNew
             testit = ResultsAreOn
             ZoomBoxZoomColor = CInt(ShowTransparentLevel)
             ZoomBoxUnZoomColor = Math.Max(ZoomBoxZoomColor + 55, 0)
-            ZoomBoxUnZoomColor = Math.Min(ZoomBoxZoomColor + 125, 256)
+            ZoomBoxUnZoomColor = Math.Min(ZoomBoxZoomColor + 125, 255)
         End If
 
         '
@@ -604,6 +604,7 @@ Partial Public Class FormMainNew
                         Dim TransientPen As New Pen(Color.FromArgb(ZoomBoxZoomColor, Color.Blue), 1.0F)
                         TransientPen.Width = 2.0F
                         P3.DesignSections(MSNO).Staging(0).S(nStageDisplay).Water.TransientSurface.Draw(g, Xo, Zo, myLocalXY, TransientPen)
+                        TransientPen.Dispose()
                     End If
                 End If
                 ' The suction curve line is drawn only for stages with an unsaturated analysis
@@ -614,6 +615,7 @@ Partial Public Class FormMainNew
                         Dim SWCCPen As New Pen(Color.FromArgb(ZoomBoxZoomColor, Color.BlueViolet), 1.0F)
                         SWCCPen.DashStyle = Drawing2D.DashStyle.Dash
                         DrawLinePath(g, Xo, Zo, myLocalXY, SWCCPen, MyUnsatResults.SWCCline)
+                        SWCCPen.Dispose()
                     End If
                 End If
                 DrawDeepEX2D.DrawWaveRunUpProfile(g, P3.DesignSections(MSNO), nStageDisplay, myLocalXY, Xo, Zo, ZoomBoxZoomColor)
@@ -692,7 +694,7 @@ LoadLines:
 
                     ' Springs are drawn for every wall when the section uses springs. The per-wall
                     ' check happens inside Draw_Zcut.
-                    DrawDeepEX2D.Draw_Zcut(g, P3.DesignSections(MSNO).Staging(nn).MyWall, P3.DesignSections(MSNO).Staging(0).S(nStageDisplay),
+                    DrawDeepEX2D.Draw_Zcut(g, P3.DesignSections(MSNO).Staging(nn).MyWall, P3.DesignSections(MSNO).Staging(nn).S(nStageDisplay),
                                            myLocalXY, Xo, Zo, testit, ZoomBoxZoomColor, MyFont_Small, Show_Assumptions, P3.GeneralInfo)
                 Next
 
@@ -821,7 +823,7 @@ DrawPointLoads:
             ' the lower surface elevation. For example, W = 1, top 100 and lowest surface 85 give
             ' 0.5 * Max(20, 15) = 10, so loads within wall Y ± 10 are drawn.
             LengthOfLoad = 0.5 * Math.Max(20 * P3.DesignSections(MSNO).Staging(0).MyWall.W, P3.DesignSections(MSNO).Staging(0).MyWall.Top - Math.Min(P3.DesignSections(nSection).Staging(0).S(nStageDisplay).SurfaceR(0).Y,
-                                                                P3.DesignSections(MSNO).Staging(0).S(nStageDisplay).SurfaceR(P3.DesignSections(MSNO).Staging(0).S(nStageDisplay).SurfaceL.GetUpperBound(0)).Y))
+                                                                P3.DesignSections(MSNO).Staging(0).S(nStageDisplay).SurfaceL(P3.DesignSections(MSNO).Staging(0).S(nStageDisplay).SurfaceL.GetUpperBound(0)).Y))
 
             Pointloads_Draw(g, P3.PointLoads, nStageDisplay, Xo, Zo, myLocalXY, MyARTemp, SCLlineLoad, P3.DesignSections(MSNO).Staging(0).MyWall.Y - LengthOfLoad, P3.DesignSections(MSNO).Staging(0).MyWall.Y + LengthOfLoad, MyFont_Medium)
 
@@ -836,7 +838,7 @@ VehicleNext:
             ' Vehicles are limited to half the wall length on each side of the wall's Y position.
             LengthOfLoad = P3.DesignSections(MSNO).Staging(0).MyWall.L * 0.5
 
-            Vehicles_DrawSection(g, nStageDisplay, P3.Vehicles, myLocalXY, Zo, Zo, -1, -1, MyARTemp, P3.DesignSections(MSNO).Staging(0).MyWall.Y - LengthOfLoad, P3.DesignSections(MSNO).Staging(0).MyWall.Y + LengthOfLoad)
+            Vehicles_DrawSection(g, nStageDisplay, P3.Vehicles, myLocalXY, Xo, Zo, -1, -1, MyARTemp, P3.DesignSections(MSNO).Staging(0).MyWall.Y - LengthOfLoad, P3.DesignSections(MSNO).Staging(0).MyWall.Y + LengthOfLoad)
 
         Catch ex As Exception
 
@@ -1115,7 +1117,7 @@ NoFurtherSlopeDraw:
                         End If
 
 
-                        Dim WallParent As Integer = GetMyDSparent(P3.DesignSections, ni, True)
+                        Dim WallParent As Integer = GetMyDSparent(P3.DesignSections, nSection, True)
 
 
                         Call DrawDeepEX2D.DrawMyWallNote(g, P3.DesignSections(nSection).Staging(ni).MyWall, myLocalXY, Xo, Zo, MyHeight, MyWidth, True, P3.DesignSections(nSection), ni, nStageDisplay, MyFont_Small, WidthToUse, True,
@@ -1313,7 +1315,7 @@ Skip2769:
                     If P3.DesignSections(nSection).Staging(ni).S(nStageDisplay).AnyWallIsActive Then
 
                         DrawDeepEX2D.Draw_ToeCircularSurface(g, P3.DesignSections(nSection).Staging(ni).S(nStageDisplay), myLocalXY, Xo, Zo, Show_SliceResults)
-                        P3.DesignSections(nSection).Staging(ni).S(nStageDisplay).TipWedgeFS.Draw(g, myLocalXY, Zo, Zo)
+                        P3.DesignSections(nSection).Staging(ni).S(nStageDisplay).TipWedgeFS.Draw(g, myLocalXY, Xo, Zo)
 
                         DrawDeepEX2D.Draw_ToeFS(g, P3.DesignSections(nSection).Staging(ni).S(nStageDisplay), P3.DesignSections(nSection).Staging(ni).MyWall, nStageDisplay, 8, xbasetoe, Zo + 30, False, MyFont_Small, P3.DesignSections(nSection).ShapeType,
                                                  P3.DesignSections(nSection), P3.DesignSections(nSection).Staging(ni).Wres, ni)
@@ -1658,6 +1660,7 @@ Skip2769:
         ' The bitmap refresh request is cleared on nSectionCur, the section index held by the
         ' form, not on nSection.
         P3.DesignSections(nSectionCur).UpdateBitmapsNow = False
+        If MyFont_Medium_Y IsNot MyFontMedium Then MyFont_Medium_Y.Dispose()
         ' The zoom flag is cleared after every paint, so the next paint that is not a zoom draws
         ' highlights again.
         UserIsZooming = False
