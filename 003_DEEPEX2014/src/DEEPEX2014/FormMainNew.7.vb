@@ -77,6 +77,7 @@ Partial Public Class FormMainNew
     Public Sub ClearMe(ByRef target As Object)
         Dim g As Graphics = target.CreateGraphics
         g.Clear(Color.Yellow)
+        g.Dispose()
     End Sub
 
 
@@ -141,6 +142,7 @@ Partial Public Class FormMainNew
                     g.DrawPath(C_Detect, dp.GRP)
                 End If
             Next
+            C_Detect.Dispose()
         End If
     End Sub
 
@@ -243,6 +245,7 @@ Partial Public Class FormMainNew
                     g.DrawPath(C_Detect, sc.MyDetect.GRP)
                 End If
             Next
+            C_Detect.Dispose()
         End If
     End Sub
 
