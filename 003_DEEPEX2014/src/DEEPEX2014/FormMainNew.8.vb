@@ -113,11 +113,14 @@ Partial Public Class FormMainNew
             ElseIf sTMP.StartsWith("BETAWALL") Then
                 ' Expects "BETAWALL=<angle>"; for example "BETAWALL=10" gives beta = 10. The value
                 ' goes to the Staging(0) wall of nSectionCur and marks that wall inclined.
-                Dim sSplit() As String = sTMP.Split("="c)
-                Dim beta As Double
-                beta = CDbl(sSplit(1))
-                MOD_3D_Project.Project3D.DesignSections(nSectionCur).Staging(0).MyWall.WallIsInclined = True
-                MOD_3D_Project.Project3D.DesignSections(nSectionCur).Staging(0).MyWall.BetaWall = beta
+                Try
+                    Dim sSplit() As String = sTMP.Split("="c)
+                    Dim beta As Double
+                    beta = CDbl(sSplit(1))
+                    MOD_3D_Project.Project3D.DesignSections(nSectionCur).Staging(0).MyWall.WallIsInclined = True
+                    MOD_3D_Project.Project3D.DesignSections(nSectionCur).Staging(0).MyWall.BetaWall = beta
+                Catch ex2 As Exception
+                End Try
                 GoTo Jumps
             ElseIf sTMP = "IMPORT MAGNUM" Then
                 ' Runs the same call and message as SET MAGNUM.
@@ -1945,7 +1948,7 @@ Jump1:
 
 
                             MOD_3D_Project.Project3D.DesignSections(d).MomentLoads.Add(New MOD_PARATIE.MomentLoad("Moment " & b, S_i, MOD_3D_Project.Project3D.DesignSections(d).Staging(0).S.Count - 1, nWINDEX, Zcur, MOD_3D_Project.Project3D.DesignSections(d).Staging(nWINDEX).MyWall, MOD_3D_Project.Project3D))
-                            Dim noDraw As New FRM_MomentLoad(b - 1, S_i, d)
+                            Dim noDraw As New FRM_MomentLoad(b, S_i, d)
                             ClickIs = 0
                             UseRecalculate = True
 
@@ -2200,7 +2203,7 @@ Jump1:
                     ClickIs = ClickIs + 1
                 Else
                     n = MOD_3D_Project.Project3D.DesignSections(d).Staging(0).S.Count - 1
-                    m = MOD_3D_Project.Project3D.DesignSections(d).SoilZones.Count - 1
+                    m = MOD_3D_Project.Project3D.DesignSections(d).SoilZones.Count
                     Dim zzX As New MOD_SoilZone.SoilZone
                     zzX.Name = "Zone " & m
                     zzX.SetFromLine(DrawDeepEX2D.ClickedX, DrawDeepEX2D.ClickedY, S_i, MOD_3D_Project.Project3D.DesignSections(d).GetNumberOfStages, 1)
@@ -2228,7 +2231,7 @@ Jump1:
                     ClickIs = ClickIs + 1
                 Else
                     n = MOD_3D_Project.Project3D.DesignSections(d).Staging(0).S.Count - 1
-                    m = MOD_3D_Project.Project3D.DesignSections(d).MeshRefinements.Count - 1
+                    m = MOD_3D_Project.Project3D.DesignSections(d).MeshRefinements.Count
                     Dim zzX As New MOD_MeshZone.MeshZone
                     zzX.Name = "Mesh zone " & m
                     zzX.SetFromLine(DrawDeepEX2D.ClickedX, DrawDeepEX2D.ClickedY)
