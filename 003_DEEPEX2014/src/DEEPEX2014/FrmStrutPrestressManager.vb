@@ -319,7 +319,7 @@ Public Class FrmStrutPrestressManager
         For Each r In rows
             If r Is Nothing OrElse r.RefStrut Is Nothing Then Continue For
 
-            Dim s3 As Object = r.RefStrut
+            Dim s3 As Strut3DD = r.RefStrut
             Dim stageIdx As Integer = r.FirstActiveStage
             ' Same stage lookup and fallback as in LoadData, using the stage captured when the
             ' rows were loaded.
