@@ -59,6 +59,13 @@ Public Class FRM_Bolt
     End Sub
 
     Private Sub BTNOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTNOk.Click
+        For Each t In {TXT_BoltArea, TXT_BoltDiam, TXT_BoltFu, TXT_BoltFy, TXT_HeadDiam, TXT_HeadT}
+            If Not IsNumeric(t.Text) Then
+                MessageBox.Show("Please enter a numeric value.")
+                t.Focus()
+                Exit Sub
+            End If
+        Next
         GetVals = True
         Hide()
     End Sub
