@@ -239,11 +239,11 @@ Partial Public Class FRM_ModSupport
                 MyS = TXT_S.Text
                 '-----
 
-                MySPT.MyPile.MyPile.MyPile.X = MySPT.X
-                MySPT.MyPile.MyPile.MyPile.Z = MySPT.Z
+                MySPT.MyPile.MyPile.MyPile.X = TXT_X.Text
+                MySPT.MyPile.MyPile.MyPile.Z = TXT_Z.Text
                 MySPT.Angle = MyAngle
                 MySPT.MyPile.MyPile.MyPile.Angle = MySPT.Angle
-                MySPT.MyPile.MyPile.MyPile.Li(0).Lf = MySPT.Lfix + MySPT.Lfree
+                MySPT.MyPile.MyPile.MyPile.Li(0).Lf = MyLfix + MyLfree
                 MySPT.MyPile.MyPile.MyPile.Lfree = MyLfree
                 MySPT.MyPile.MyPile.MyPile.Lfix = MyLfix
                 MySPT.MyPile.MyPile.MyPile.Index = MySPT.Index
@@ -405,17 +405,18 @@ Partial Public Class FRM_ModSupport
             Next
         End If
         ' This overwrites the live load on every stage, including those set by the range options
-        ' above. Errors are swallowed, so if wL is shorter than IsActive the stages before the
-        ' failing index keep the new load and the rest stay as they were.
+        ' above. If wL is shorter than IsActive it is extended first, and an invalid load text is
+        ' reported to the user.
         If CHK_Slab_ApplySameLoad.Checked Then
             Try
                 Dim nnStages As Integer
                 nnStages = MySPT.IsActive.GetUpperBound(0)
+                If MySPT.wL.GetUpperBound(0) < nnStages Then Array.Resize(MySPT.wL, nnStages + 1)
                 For i = 0 To nnStages
                     MySPT.wL(i) = CDbl(TXT_LLslab.Text)
                 Next
             Catch ex As Exception
-
+                MsgBox(ex.Message, MsgBoxStyle.OkOnly, MyProgName & ":  Warning")
             End Try
 
         End If
