@@ -93,7 +93,11 @@ Public Class FRM_TopoConnectionOptions
             ' Worked example: "C:\a\b.txt" has length 10 and its last period at 6, so extLen is 3
             ' and ext is "txt".
             Dim extLen As Integer = path.Length - PeriodIndex - 1
-            ext = path.Substring(PeriodIndex + 1, extLen)
+            If PeriodIndex > LastSlash Then
+                ext = path.Substring(PeriodIndex + 1, extLen)
+            Else
+                ext = ""
+            End If
             TXT_FileEXT.Text = ext
 
             'Get file name
@@ -106,6 +110,7 @@ Public Class FRM_TopoConnectionOptions
             Me.NewFileIsImported = True
 
         End If
+        opf.Dispose()
 
     End Sub
 End Class
