@@ -14,7 +14,9 @@ Public Class Frm_optimizationMeasurements
 
     Private Sub Button1_Click_1(sender As Object, e As EventArgs) Handles Button1.Click
         ' RunWorkerAsync throws InvalidOperationException while the worker is still busy.
-        BackgroundWorker1.RunWorkerAsync()
+        If Not BackgroundWorker1.IsBusy Then
+            BackgroundWorker1.RunWorkerAsync()
+        End If
 
 
     End Sub
