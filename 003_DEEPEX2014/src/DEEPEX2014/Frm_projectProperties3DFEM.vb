@@ -41,6 +41,9 @@ Public Class FRM_projectProperties3DFEM
     End Sub
 
     Private Sub BTN_ok_Click(sender As Object, e As EventArgs) Handles BTN_ok.Click
+        For Each t As Control In New Control() {txt_xmin, txt_ymin, txt_zmin, txt_xmax, txt_ymax, TXT_minC}
+            If Not IsNumeric(t.Text) Then t.Focus() : Exit Sub
+        Next
         FEM3dpropertiesREF.Xmin = txt_xmin.Text
         FEM3dpropertiesREF.Ymin = txt_ymin.Text
         FEM3dpropertiesREF.Zmin = txt_zmin.Text
@@ -48,7 +51,7 @@ Public Class FRM_projectProperties3DFEM
         FEM3dpropertiesREF.Ymax = txt_ymax.Text
         FEM3dpropertiesREF.FE_MeshDiscritization3D = CBX_Coarse.SelectedIndex
         FEM3dpropertiesREF.FE_UserdefinedMesh3D = CHK_userdefinedmesh.Checked
-        FEM3dpropertiesREF.FE_soilmesh3D = TXT_soilsize.Text
+        If IsNumeric(TXT_soilsize.Text) Then FEM3dpropertiesREF.FE_soilmesh3D = TXT_soilsize.Text
         ' Called after the three mesh fields above so it sees the new values.
         FEM3dpropertiesREF.AdjustAutomaticMeshFactors()
         FEM3dpropertiesREF.FE_HardeningSoil_Solution = CBX_HS_MODEL.SelectedIndex
