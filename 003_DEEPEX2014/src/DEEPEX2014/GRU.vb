@@ -124,7 +124,7 @@ Public Class GRU
                 For Each match As Match In matches
                     ' For "|a|[1 2]|b|", the matches at 0 and 8 give a start of 3 and a length of
                     ' 8 - 0 - 3 = 5, which is "[1 2]".
-                    TargetString = output.Substring(matches(0).Index + matches(0).Value.Length, matches(1).Index - matches(0).Index - matches(1).Value.Length)
+                    TargetString = output.Substring(matches(0).Index + matches(0).Value.Length, matches(1).Index - matches(0).Index - matches(0).Value.Length)
                 Next
 
             Else
@@ -148,9 +148,9 @@ Public Class GRU
                     Dim subString = str.Split(New String() {vbCrLf, "&", " ", ""}, StringSplitOptions.None)
                     For Each s In subString
                         If s = "" Or s = vbCrLf Then Continue For
-                        ' Double.Parse uses the current culture, so a token that is not a number
+                        ' Double.Parse uses the invariant culture, so a token that is not a number
                         ' in that culture throws.
-                        List.Add(Double.Parse(s))
+                        List.Add(Double.Parse(s, Globalization.CultureInfo.InvariantCulture))
                     Next
                     If List.Count = 0 Then Continue For
                 Next
