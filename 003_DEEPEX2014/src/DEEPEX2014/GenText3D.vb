@@ -70,7 +70,9 @@ Public Class GenText3D
             GL.Vertex3(xo + h * Nv(0) + w * Nh(0), yo + h * Nv(1) + w * Nh(1), zo + w * Nh(2) + h * Nv(2) + dch)
             GL.TexCoord2(font.xi(ic), font.yi(ic))
             GL.Vertex3(xo + h * Nv(0), yo + h * Nv(1), zo + h * Nv(2) + dch)
-            xo += w
+            xo += w * Nh(0)
+            yo += w * Nh(1)
+            zo += w * Nh(2)
         Next
         GL.End()
         GL.Disable(EnableCap.Texture2D)
