@@ -94,7 +94,7 @@ Partial Public Class Gr3D_Circle
     Call normalizeVector(nsec)
     Dim vertices() As Single = SectionVerticesCir(xc, yc, zc, lcx, lcy, lcz, thetax, thetay, thetaz)
     Dim colors() As Single = SectionColorsCir(color)
-    Dim normals() As Single = SectionNormalsCir(vertices, xc, yc, zc, lcx)
+    Dim normals() As Single = SectionNormalsCir(vertices, xc, yc, zc, nsec)
     For ii = 0 To vertices.GetUpperBound(0)
       graphics.vertices(vertexid + ii) = vertices(ii)
       graphics.Wirevertices(vertexid + ii) = vertices(ii)
