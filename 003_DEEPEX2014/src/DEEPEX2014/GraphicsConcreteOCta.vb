@@ -72,12 +72,12 @@ Public Class GraphicsConcreteOCta : Inherits Graphics2D
                 Next
             Else
 
-                ' Bars are evenly spaced on radius (D - hc)/2, starting where teta is 0 (x 0, y
+                ' Bars are evenly spaced on radius (D - 2hc)/2, starting where teta is 0 (x 0, y
                 ' positive). For example, 8 bars are 45 degrees apart. A count of 0 draws none.
                 For i = 1 To longBarCount
                     teta = 2 * Math.PI * (i - 1) / longBarCount
-                    x = (D - hc) / 2 * Math.Sin(teta)
-                    y = (D - hc) / 2 * Math.Cos(teta)
+                    x = (D - 2 * hc) / 2 * Math.Sin(teta)
+                    y = (D - 2 * hc) / 2 * Math.Cos(teta)
                     drawFillCircle(pen, Brushes.Black, longBarDiameter, scale, x, y)
                 Next
             End If
