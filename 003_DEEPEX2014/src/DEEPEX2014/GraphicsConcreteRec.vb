@@ -64,8 +64,8 @@ Public Class GraphicsConcreteRec
                         For ii = 1 To userreinforcement(i - 1).nBars
                             ' Bars are spaced evenly from (X1,Y1) to (X2,Y2), both ends included.
                             ' With 3 bars from X=0 to X=1 they sit at 0, 0.5 and 1.
-                            Dim xii As Single = userreinforcement(i - 1).X1 + (ii - 1) / (userreinforcement(i - 1).nBars - 1) * (userreinforcement(i - 1).X2 - userreinforcement(i - 1).X1)
-                            Dim yii As Single = userreinforcement(i - 1).Y1 + (ii - 1) / (userreinforcement(i - 1).nBars - 1) * (userreinforcement(i - 1).Y2 - userreinforcement(i - 1).Y1)
+                            Dim xii As Single = userreinforcement(i - 1).X1 + (ii - 1) / Math.Max(1, userreinforcement(i - 1).nBars - 1) * (userreinforcement(i - 1).X2 - userreinforcement(i - 1).X1)
+                            Dim yii As Single = userreinforcement(i - 1).Y1 + (ii - 1) / Math.Max(1, userreinforcement(i - 1).nBars - 1) * (userreinforcement(i - 1).Y2 - userreinforcement(i - 1).Y1)
                             drawFillCircle(pen, Brushes.Black, userreinforcement(i - 1).R.D, scale, xii, yii)
                         Next
                     Next
@@ -123,7 +123,7 @@ Public Class GraphicsConcreteRec
 
         ' scalediv is the free space above the section in model units. Dimension rows sit at 25%
         ' and 75% of it.
-        Dim dim_max As Object = Math.Max(W, H), scalediv As Object = Me.height / 2 / scale - H / 2
+        Dim dim_max As Object = H, scalediv As Object = Me.height / 2 / scale - H / 2
         drawHorizontalDimensions(pen, -W / 2, W / 2, dim_max / 2 + scalediv * 0.75, dim_max / 2 + scalediv * 0.75, Math.Round(W, 2) & MOD_3D_Project.Project3D.GeneralInfo.UnitD, scale, scale)
         drawHorizontalDimensions(pen, W / 2 - hcW, W / 2, dim_max / 2 + scalediv * 0.25, dim_max / 2 + scalediv * 0.25, Math.Round(hcW, 2) & MOD_3D_Project.Project3D.GeneralInfo.UnitD, scale, scale)
         drawHorizontalDimensions(pen, -W / 2 + hcW, -W / 2, dim_max / 2 + scalediv * 0.25, dim_max / 2 + scalediv * 0.25, Math.Round(hcW, 2) & MOD_3D_Project.Project3D.GeneralInfo.UnitD, scale, scale)
