@@ -55,9 +55,9 @@ Namespace DEEPEX2014
                 ' and atan(0.04/0.3) ≈ 0.133 rad.
                 Me.helicalDiameter(j) = convD * Math.Sqrt((MyPlates(k).Dh ^ 2 + (MyPlates(k).Pitch / 2) ^ 2))
                 Me.helicalTheta(j) = Math.Atan(MyPlates(k).Pitch / 2 / MyPlates(k).Dh)
-                ' With UBound of 1 or less, every helix reuses MyPlates(0). Otherwise MyPlates
+                ' With a single plate, every helix reuses MyPlates(0). Otherwise MyPlates
                 ' must hold at least Nhelix entries.
-                If UBound(MyPlates) > 1 Then k += 1
+                If MyPlates.Count > 1 Then k += 1
             Next
             Me.HelicalNum = Nhelix
         End Sub
