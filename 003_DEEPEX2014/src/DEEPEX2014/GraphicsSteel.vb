@@ -78,7 +78,7 @@ Public Class GraphicsSteelCirc
             ' 4.909 gives sqrt(6.25) = 2.5.
             Dlong = Math.Sqrt(4 * along / Math.PI)
         End If
-        Me.Nbundle = Me.Nbundle
+        Me.Nbundle = nbundle
         Me.externalcasing = externalcasing
         If externalcasing Then
             Me.tfex = tfex
@@ -241,7 +241,7 @@ Public Class GraphicsSteelPipe
             Me.Nlong = nlong
             Dlong = Math.Sqrt(4 * along / Math.PI)
         End If
-        Me.Nbundle = Me.Nbundle
+        Me.Nbundle = nbundle
         Me.externalcasing = externalcasing
         If externalcasing Then
             Me.tfex = tfex
