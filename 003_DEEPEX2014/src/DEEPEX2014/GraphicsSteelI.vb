@@ -37,7 +37,7 @@ Public Class GraphicsSteelI
             ' Bar diameter from the bar area, d = sqrt(4A / pi). Example: along = 3.1416 gives 2.
             Me.Dlong = Math.Sqrt(4 * along / 3.141592653589793)
         End If
-        Me.Nbundle = Me.Nbundle
+        Me.Nbundle = nbundle
 
         Me.externalcasing = externalcasing
         If externalcasing Then
