@@ -22,7 +22,7 @@ Public Class GraphicsSteelSolidRec
             ' gives Dlong = 2.
             Me.Dlong = Math.Sqrt(4 * along / Math.PI)
         End If
-        Me.Nbundle = Me.Nbundle
+        Me.Nbundle = nbundle
         Me.externalcasing = externalcasing
         If externalcasing Then
             Me.tfex = tfex
