@@ -21,7 +21,7 @@ Public Class GraphicsSteelTubular
             Me.Nlong = nlong
             Me.Dlong = Math.Sqrt(4 * along / Math.PI)
         End If
-        Me.Nbundle = Me.Nbundle
+        Me.Nbundle = nbundle
         Me.externalcasing = externalcasing
         If externalcasing Then
             Me.tfex = tfex
