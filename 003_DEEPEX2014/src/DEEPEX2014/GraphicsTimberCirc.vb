@@ -15,6 +15,7 @@ Public Class GraphicsTimberCirc
         Dim scale As Single = 0.7 * Math.Min(width, height) / diameter
         Dim brush As HatchBrush = New HatchBrush(HatchStyle.DarkUpwardDiagonal, Color.SandyBrown, Color.SaddleBrown)
         drawFillCircle(pen, brush, D, scale)
+        brush.Dispose()
         ' This is the free space above the circle, in model units. The dimension sits 3/4 of the
         ' way into it.
         Dim heightrem = height / 2 / scale - D / 2
