@@ -42,6 +42,7 @@ Public Class GraphicsTimberCircSide
             MaxDiameter = maxdiameter1
             drawFillRectangular(pen, Mybrush, maxdiameter1, DL, scalex, scaley, 0, L / 2 - li - DL / 2)
         End If
+        Mybrush.Dispose()
 
         ' The mark is drawn only when the axis point falls inside the drawn segment [li, li + DL].
         If L - pointofaxis * L >= li And L - pointofaxis * L <= li + DL Then
