@@ -48,6 +48,7 @@ Public Class ConnectionShellToSoil
     ''' must be filled in step. The plane and perimeter tests look only at the N1 node.
     ''' </summary>
     Public Sub locateSoilInterface_doubleSide(ByRef shell As FEslab3D, ByRef Interf3D As InterfaceGroupFE3D)
+        If Interf3D Is Nothing Then Exit Sub
         For i = 0 To Interf3D.soilnodesN1.Count - 1
             If shell.WallPlane.IsInPlane(Interf3D.soilnodesN1(i).x, Interf3D.soilnodesN1(i).y, Interf3D.soilnodesN1(i).z) Then
                 If shell.withinperimeter(Interf3D.soilnodesN1(i).x, Interf3D.soilnodesN1(i).y, Interf3D.soilnodesN1(i).z) Then
@@ -68,16 +69,16 @@ Public Class ConnectionShellToSoil
         Next
     End Sub
     ''' <summary>
-    ''' Shell nodes are matched to contact nodes by exact coordinate equality. Springs later pair
-    ''' ContactN1(k) with nodeshell(k) by index, so the two lists stay aligned only while every
-    ''' contact node finds a shell node at identical x, y and z.
+    ''' Shell nodes are matched to contact nodes by coordinates within 0.0001 on each axis. Springs
+    ''' later pair ContactN1(k) with nodeshell(k) by index, so the two lists stay aligned only while
+    ''' every contact node finds a shell node within that tolerance.
     ''' </summary>
     Public Sub CreateInterface(ByRef shell As FEslab3D, ByRef eleid As Integer)
         For k = 0 To ContactN1.Count - 1
             For i = 0 To shell.slabNodes.Count - 1
-                If ContactN1(k).x = shell.slabNodes(i).x Then
-                    If ContactN1(k).y = shell.slabNodes(i).y Then
-                        If ContactN1(k).z = shell.slabNodes(i).z Then
+                If Math.Abs(ContactN1(k).x - shell.slabNodes(i).x) <= 0.0001 Then
+                    If Math.Abs(ContactN1(k).y - shell.slabNodes(i).y) <= 0.0001 Then
+                        If Math.Abs(ContactN1(k).z - shell.slabNodes(i).z) <= 0.0001 Then
                             nodeshell.Add(shell.slabNodes(i))
                             Exit For
                         End If
@@ -232,6 +233,7 @@ Public Class connectionVolumeToSoil
         Call createELements(eleid)
     End Sub
     Public Sub createELements(ByRef eleid As Integer)
+        If connectionType <> connectionType_spring Then Exit Sub
         For k = 0 To ContactVolume.Count - 1
             springElements.Add(New FEspring3DOFelastic3D(eleid + 1, ContactSoil(k), ContactVolume(k), 40000000.0, 40000000.0, 40000000.0))
             eleid += 1
