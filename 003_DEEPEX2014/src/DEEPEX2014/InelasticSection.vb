@@ -71,12 +71,14 @@ Public Class InelasticSection
         CirlayerData(4) = yc
         CirlayerData(5) = zc
         CirlayerData(6) = radius
+        CirlayerData(7) = startAng
+        CirlayerData(8) = endAng
         CirLayers.Add(CirlayerData)
     End Sub
     Public Function OutputCirLayer(ByVal i As Single) 'i=1,2,3,...
         Dim str As String = "layer circ "
-        ' Only slots 1 to 6 are written out.
-        For j = 1 To 6
+        ' Slots 1 to 8 are written out, including the start and end angles.
+        For j = 1 To 8
             str = str & CirLayers(i - 1)(j) & " "
         Next
         Return str
@@ -139,7 +141,7 @@ Public Class InelasticSection
     End Function
 
     Public Overrides Sub InputPipe(ByVal mattag, ByVal Dpipe, ByVal tpipe, ByVal Es)
-        InputCirPatch(mattag, 20, 10, 0, 0, Dpipe / 2, (Dpipe - 2 * tpipe) / 2)
+        InputCirPatch(mattag, 20, 10, 0, 0, (Dpipe - 2 * tpipe) / 2, Dpipe / 2)
         ' Unlike the other shapes, the pipe adds to the GJ already held. D = 0.5, t = 0.01 and Es
         ' = 2e8 add about 57800.
         Me.GJ = GJ + Es / 1.6 * (Math.PI * Dpipe ^ 4 / 64 - Math.PI * (Dpipe - 2 * tpipe) ^ 4 / 64)
