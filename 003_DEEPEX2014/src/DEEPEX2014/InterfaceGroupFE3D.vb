@@ -32,8 +32,9 @@ Public Class InterfaceGroupFE3D
                     ' centre for the original node and toward it for the twin. For a node at (5,
                     ' 0) with the centre at (0, 0), dist = 5, the original gets virtual x = 5.1
                     ' and the twin 4.9. dist is 0 for a node on the vertical through the centre,
-                    ' and the offsets then come out NaN.
+                    ' and no offset is then applied.
                     Dim dist As Double = Math.Sqrt((perimeter.xc - system.soilNodes(i).x) ^ 2 + (perimeter.yc - system.soilNodes(i).y) ^ 2)
+                    If dist = 0 Then dist = 1
                     Dim x2 As Double = system.soilNodes(i).x - 0.1 * (perimeter.xc - system.soilNodes(i).x) / dist
                     Dim y2 As Double = system.soilNodes(i).y - 0.1 * (perimeter.yc - system.soilNodes(i).y) / dist
                     Dim z2 As Double = system.soilNodes(i).z
