@@ -54,9 +54,9 @@ Public Class Layer
     End Function
     Function BottomStress() As Object
         If UnderWater = True Then
-            ' Under water the unit weight used is the larger of gb - gw and gw; e.g. stressZ 100,
-            ' thickness 2, gb 18, gw 10 gives 100 - 2 * 10 = 80.
-            Return stressZ - (zf - zi) * Math.Max(gb - gw, gw) ' under water stress difference
+            ' Under water gb already holds the buoyant weight (each subclass sets it to the unit
+            ' weight less gw), as Pu uses it within the layer; e.g. 18 - 10 gives gb 8.
+            Return stressZ - (zf - zi) * gb ' under water stress difference
         Else
             Return stressZ - (zf - zi) * gb ' dry soil stress difference
         End If
