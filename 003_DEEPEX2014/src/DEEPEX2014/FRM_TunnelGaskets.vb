@@ -555,6 +555,9 @@ Public Class FRM_TunnelGaskets
         VAL.GASKETS(i).WaterTightnessDiagrams.RemoveAt(j)
 
         LST_WAT.Items.RemoveAt(j)
+        For k As Integer = j To LST_WAT.Items.Count - 1
+            LST_WAT.Items.Item(k) = (k + 1) & ": Offset " & VAL.GASKETS(i).WaterTightnessDiagrams(k).OffsetMM
+        Next
     End Sub
 
     Private Sub BTN_WAT_CLONE_Click(sender As Object, e As System.EventArgs) Handles BTN_WAT_CLONE.Click
@@ -640,6 +643,7 @@ Public Class FRM_TunnelGaskets
                 g.TAG = MOD_TunnelGasket.TunnelGasket.GetNextTag
                 VAL.GASKETS.Add(g)
                 LST.Items.Add(g.Name)
+                LST.Enabled = True
                 LST.SelectedIndex = LST.Items.Count - 1
                 BTN_DELETE.Enabled = True
                 BTN_Clone.Enabled = True
