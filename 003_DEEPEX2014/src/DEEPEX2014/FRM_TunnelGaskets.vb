@@ -600,6 +600,9 @@ Public Class FRM_TunnelGaskets
         VAL.GASKETS(i).GapDiagrams.RemoveAt(j)
 
         LST_GAP.Items.RemoveAt(j)
+        For k As Integer = j To LST_GAP.Items.Count - 1
+            LST_GAP.Items.Item(k) = (k + 1) & ": Offset " & VAL.GASKETS(i).GapDiagrams(k).OffsetMM
+        Next
     End Sub
 
     Private Sub BTN_GAP_CLONE_Click(sender As Object, e As System.EventArgs) Handles BTN_GAP_CLONE.Click
