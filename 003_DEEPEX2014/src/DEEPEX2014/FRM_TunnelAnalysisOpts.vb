@@ -64,13 +64,12 @@ Public Class FRM_TunnelAnalysisOpts
         If IsNumeric(TXT_tangFactor.Text) = True Then
             If TXT_tangFactor.Text < 0 Then
                 MsgBox("Add a positive Numeric Value!", vbCritical)
-                ' The reset value is in the box's percent units, so it is stored as 1/3 / 100,
-                ' about 0.0033.
-                TXT_tangFactor.Text = 1 / 3
+                ' The reset value is in the box's percent units: 33.3 is stored as 0.333.
+                TXT_tangFactor.Text = 33.3
             End If
         Else
             MsgBox("Add a positive Numeric Value!", vbCritical)
-            TXT_tangFactor.Text = 1 / 3
+            TXT_tangFactor.Text = 33.3
         End If
 
     End Sub
