@@ -443,6 +443,7 @@ Public Class FRM_TunnelRingTemplate
         Dim L As Double
         If Not Double.TryParse(TXT_PrefferedAngle.Text, ANGLE) Then TXT_PrefferedAngle.Focus() : Exit Sub
         If Not Double.TryParse(TXT_L.Text, L) Then TXT_L.Focus() : Exit Sub
+        If Not IsNumeric(TXT_MinRotation.Text) Then TXT_MinRotation.Focus() : Exit Sub
 
 
         ' The length typed in the box is scaled by ConvLD for the generator; zero or negative is
@@ -495,6 +496,7 @@ Public Class FRM_TunnelRingTemplate
         Dim L As Double
         If Not Double.TryParse(TXT_PrefferedAngle.Text, ANGLE) Then TXT_PrefferedAngle.Focus() : Exit Sub
         If Not Double.TryParse(TXT_L.Text, L) Then TXT_L.Focus() : Exit Sub
+        If Not IsNumeric(TXT_MinRotation.Text) Then TXT_MinRotation.Focus() : Exit Sub
 
         L *= Project3D.GeneralInfo.ConvLD
         If L <= 0 Then L = -1
@@ -587,6 +589,7 @@ Public Class FRM_TunnelRingTemplate
         Dim L As Double
         If Not Double.TryParse(TXT_PrefferedAngle.Text, ANGLE) Then TXT_PrefferedAngle.Focus() : Exit Sub
         If Not Double.TryParse(TXT_L.Text, L) Then TXT_L.Focus() : Exit Sub
+        If Not IsNumeric(TXT_MinRotation.Text) Then TXT_MinRotation.Focus() : Exit Sub
 
         L *= Project3D.GeneralInfo.ConvLD
         If L <= 0 Then L = -1
@@ -596,7 +599,7 @@ Public Class FRM_TunnelRingTemplate
         Dim MyOff As Double = 0.0#
         ' The typed offset is used only while the offset panel is visible (taper type 1);
         ' otherwise, or when it is zero, 0.05 is used in metric or 2 in English.
-        If PAN_TAPER_OFFSET.Visible Then MyOff = TXT_TaperOffset.Text
+        If PAN_TAPER_OFFSET.Visible AndAlso Not Double.TryParse(TXT_TaperOffset.Text, MyOff) Then TXT_TaperOffset.Focus() : Exit Sub
         If MyOff = 0 Then
             MyOff = 0.05
             If Project3D.GeneralInfo.UnitSystem = UnitSystemEnum.English Then MyOff = 2
@@ -652,6 +655,7 @@ Public Class FRM_TunnelRingTemplate
         Dim L As Double
         If Not Double.TryParse(TXT_PrefferedAngle.Text, ANGLE) Then TXT_PrefferedAngle.Focus() : Exit Sub
         If Not Double.TryParse(TXT_L.Text, L) Then TXT_L.Focus() : Exit Sub
+        If Not IsNumeric(TXT_MinRotation.Text) Then TXT_MinRotation.Focus() : Exit Sub
 
         L *= Project3D.GeneralInfo.ConvLD
         If L <= 0 Then L = -1
@@ -659,7 +663,7 @@ Public Class FRM_TunnelRingTemplate
 
         Dim MyOffA As Double = T
         Dim MyOff As Double = 0.0#
-        If PAN_TAPER_OFFSET.Visible Then MyOff = TXT_TaperOffset.Text
+        If PAN_TAPER_OFFSET.Visible AndAlso Not Double.TryParse(TXT_TaperOffset.Text, MyOff) Then TXT_TaperOffset.Focus() : Exit Sub
         If MyOff = 0 Then
             MyOff = 0.05
             If Project3D.GeneralInfo.UnitSystem = UnitSystemEnum.English Then MyOff = 2
