@@ -43,6 +43,7 @@ Partial Public Class FRM_TunnelSec
         Dim FRM As New FRM_DrawGenericTunnel(L(ID).GenericSection)
 
         FRM.ShowDialog()
+        FRM.Dispose()
 
         ' The segment grid is rebuilt from the edited section. The CAD selection is then matched
         ' to the grid, or -1 when no row is selected.
