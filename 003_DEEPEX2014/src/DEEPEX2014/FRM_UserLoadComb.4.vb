@@ -96,7 +96,7 @@ Namespace DEEPEX2014
             s.IgnoreNormalTiebackAtWall = CHK_IgnoreNormalTiebackAtWall.Checked
             s.SlopeFactorForTiebackShear = CDbl(TXT_SlopeFactorForTiebackShear.Text)
             'slopeweb
-            CHK_HasFSrecommendations.Checked = s.HasFSrecommendations
+            s.HasFSrecommendations = CHK_HasFSrecommendations.Checked
             GetFSrequirements(s.FSrecommend)
 
             ' The same routine fills each of the three grids from its own list.
