@@ -182,7 +182,7 @@ NextI:
             WS.RemoveAt(I)
             LST_Wales.Items.RemoveAt(I)
             Array_RemoveItem(LST, I)
-            LST_Wales.SelectedIndex = I - 1
+            LST_Wales.SelectedIndex = Math.Max(I - 1, 0)
         End If
 
     End Sub
