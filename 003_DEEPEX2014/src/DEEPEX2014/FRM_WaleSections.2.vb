@@ -118,6 +118,8 @@ Partial Public Class FRM_WaleSections
         If W.Count = 0 Then Exit Sub
         Dim J As Integer
         For I = 0 To W.Count - 1
+            ' Supports on hydraulic walers index another list and are left as they are.
+            If W(I).UseHydraulicWalers Then GoTo NextI
             J = W(I).SectionIndex
             For K = 0 To LST.GetUpperBound(0)
                 If LST(K) = J Then
