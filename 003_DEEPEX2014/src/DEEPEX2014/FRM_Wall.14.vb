@@ -165,6 +165,7 @@ Partial Public Class FRM_Wall
             Select Case tag
                 Case 0
                     UpdateMaterialList(CBX_SteelMat, P3.Steel)
+                    nMAT = Math.Min(nMAT, P3.Steel.GetUpperBound(0))
                     CBX_SteelMat.SelectedIndex = nMAT
                 Case 1
                     UpdateMaterialList(CBX_ConcMat, P3.Concrete)
@@ -181,6 +182,7 @@ Partial Public Class FRM_Wall
                     CBX_UnreinforcedPiles.SelectedIndex = nconcMAT + 1
                 Case 2
                     UpdateMaterialList(CBX_RebarMat, P3.RebarSteel)
+                    nMAT = Math.Min(nMAT, P3.RebarSteel.GetUpperBound(0))
                     CBX_RebarMat.SelectedIndex = nMAT
                 Case 3
                     UpdateMaterialList(CBX_ConcMat, P3.Concrete)
@@ -191,6 +193,7 @@ Partial Public Class FRM_Wall
                     CBX_UnreinforcedPiles.SelectedIndex = nconcMAT + 1
                 Case 4
                     UpdateMaterialList(CBX_TimberMAT, P3.Timber)
+                    nMAT = Math.Min(nMAT, P3.Timber.GetUpperBound(0))
                     CBX_TimberMAT.SelectedIndex = nMAT
             End Select
 
