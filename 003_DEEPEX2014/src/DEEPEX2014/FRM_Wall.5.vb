@@ -71,7 +71,7 @@ Partial Public Class FRM_Wall
 
             ' The bar count comes straight from the text box, which must hold a number here or the
             ' assignment throws.
-            MyW1(nLST).Diaphragm(nD).RStop(0).N = TXT_NRtop.Text
+            MyW1(nLST).Diaphragm(nD).RStop(0).N = Int(CDbl(TXT_NRtop.Text))
             ' Steel area is bar area times bar count, rounded to GeneralInfo.RoundA decimals. For
             ' example, a bar area of 3.14 with 4 bars gives 12.56.
             MyW1(nLST).Diaphragm(nD).RStop(0).Ast = Math.Round(MyW1(nLST).Diaphragm(nD).RStop(0).R.Ast * MyW1(nLST).Diaphragm(nD).RStop(0).N, GeneralInfo.RoundA)
@@ -90,7 +90,7 @@ Partial Public Class FRM_Wall
         ' touch only the first bottom layer of the first diaphragm entry.
         If ind >= 0 And NewRbot <> MyW1(nLST).Diaphragm(nD).RSbot(0).R.Name Then
             MyW1(nLST).Diaphragm(nD).RSbot(0).R = RebarFrom(Rebars, NewRbot)
-            MyW1(nLST).Diaphragm(nD).RSbot(0).N = TXT_NRbot.Text
+            MyW1(nLST).Diaphragm(nD).RSbot(0).N = Int(CDbl(TXT_NRbot.Text))
             MyW1(nLST).Diaphragm(nD).RSbot(0).Ast = Math.Round(MyW1(nLST).Diaphragm(nD).RSbot(0).R.Ast * MyW1(nLST).Diaphragm(nD).RSbot(0).N, GeneralInfo.RoundA)
             TXT_AsBot.Text = MyW1(nLST).Diaphragm(nD).RSbot(0).Ast
         End If
