@@ -355,6 +355,7 @@ Partial Public Class FRM_Wall
         If RB_SoldierPile.Checked Or RB_TangentPile.Checked Then
             MyW1(nLST).Spass = Math.Min(MyW1(nLST).Spass, MyW1(nLST).S)
             MyW1(nLST).Sact = Math.Min(MyW1(nLST).Sact, MyW1(nLST).S)
+            MyW1(nLST).Swater = Math.Min(MyW1(nLST).Swater, MyW1(nLST).Sact)
         End If
         If RB_DiaphragmWall.Checked Then
             'Code for diaphragm wall
