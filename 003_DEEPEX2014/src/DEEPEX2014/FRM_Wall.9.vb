@@ -137,7 +137,7 @@ Partial Public Class FRM_Wall
                                 Dim CONCIX As Double
 
                                 ' If a conversion or the recalculation fails, the update is
-                                ' skipped without a message, and the tab below is still switched.
+                                ' skipped with a message, and the tab below is still switched.
                                 Swall = TXT_Dsp.Text
                                 Dout = TXT_TwSP.Text
                                 CONCIX = TXT_ConcIeffect.Text
@@ -145,6 +145,7 @@ Partial Public Class FRM_Wall
 
                                 UpdateMyPipeProp(Swall, Dout, CHK_FillConc.Checked, CONCIX)
                             Catch ex As Exception
+                                MsgBox(ex.Message, MsgBoxStyle.OkOnly, MyProgName & ": Warning")
                             End Try
                             TabControl2.SelectedIndex = 1
                         End If
@@ -217,6 +218,7 @@ Partial Public Class FRM_Wall
 
                             UpdateMyPipeProp(Swall, Dout, CHK_FillConc.Checked, CONCIX)
                         Catch ex As Exception
+                            MsgBox(ex.Message, MsgBoxStyle.OkOnly, MyProgName & ": Warning")
                         End Try
                         TabControl2.SelectedTab = TabPageSP
                     End If
