@@ -64,7 +64,7 @@ L0:
         Catch ex As Exception
         End Try
     End Sub
-    Private Sub CBX_CMB_Section_SelectionChangedCommitted(sender As Object, e As EventArgs) Handles CBX_CMB_Section.SelectedIndexChanged
+    Private Sub CBX_CMB_Section_SelectionChangedCommitted(sender As Object, e As EventArgs) Handles CBX_CMB_Section.SelectionChangeCommitted
         ' Any failure in the lookup ends the handler silently with no message.
         On Error GoTo L0
         Dim n, i As Integer
@@ -73,7 +73,7 @@ L0:
         If i < 0 Then Exit Sub
 
         Dim s As String
-        s = CBX_CMB_Section.Text
+        s = CBX_CMB_Section.GetItemText(CBX_CMB_Section.SelectedItem)
 
         Dim Man As String
         Man = CBX_COMB_MAN.Text.ToUpper
