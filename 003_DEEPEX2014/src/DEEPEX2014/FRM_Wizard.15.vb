@@ -360,7 +360,7 @@ Partial Public Class FRM_Wizard
                                     If (Lfree * Math.Abs(Math.Cos(TieAngle * Math.PI / 180))) > MaxLfree Then Lfree = MaxLfree / Math.Abs(Math.Cos(TieAngle * Math.PI / 180))
                                 End If
                             Else 'if all support point at same toe point
-                                If Math.Abs(Math.Sin(TieAngle * Math.PI / 180)) = 0 Or Math.Abs(Math.Sin(TieAngle * Math.PI / 180)) = 1 Then 'vertical raker or horizontal raker[ie a horizontal strut]
+                                If Math.Round(Math.Abs(Math.Sin(TieAngle * Math.PI / 180)), 9) = 0 Or Math.Round(Math.Abs(Math.Sin(TieAngle * Math.PI / 180)), 9) = 1 Then 'vertical raker or horizontal raker[ie a horizontal strut]
                                     Lfree = FRM.TXT_B.Text
                                 Else
                                     ' All rakers end at one toe, set by the top support: a drop of
