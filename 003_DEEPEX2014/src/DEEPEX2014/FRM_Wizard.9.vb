@@ -425,29 +425,29 @@ Partial Public Class FRM_Wizard
         Return Reasonable
     End Function
     ''' <summary>
-    ''' Setting SelectedIndex in the button handlers raises this event afterwards. The English
-    ''' captions set here are therefore the ones left showing.
+    ''' Setting SelectedIndex in the button handlers raises this event afterwards. The captions
+    ''' set here, in the selected language, are therefore the ones left showing.
     ''' </summary>
     Private Sub TBC_Wizard_SelectedIndexChanged(sender As Object, e As EventArgs) Handles TBC_Wizard.SelectedIndexChanged
         Select Case TBC_Wizard.SelectedIndex
             Case 0
                 BTN_Previous.Visible = False
-                BTN_Next.Text = "Next"
+                BTN_Next.Text = If(LangNumber = 1, "Successivo", "Next")
             Case 1
                 BTN_Previous.Visible = True
-                BTN_Next.Text = "Next"
+                BTN_Next.Text = If(LangNumber = 1, "Successivo", "Next")
             Case 2
                 BTN_Previous.Visible = True
-                BTN_Next.Text = "Next"
+                BTN_Next.Text = If(LangNumber = 1, "Successivo", "Next")
             Case 3
                 BTN_Previous.Visible = True
-                BTN_Next.Text = "Next"
+                BTN_Next.Text = If(LangNumber = 1, "Successivo", "Next")
             Case 4
                 BTN_Previous.Visible = True
-                BTN_Next.Text = "Next"
+                BTN_Next.Text = If(LangNumber = 1, "Successivo", "Next")
             Case 5
                 BTN_Previous.Visible = True
-                BTN_Next.Text = "Next"
+                BTN_Next.Text = If(LangNumber = 1, "Successivo", "Next")
             Case 6
                 BTN_Previous.Visible = True
                 BTN_Next.Text = "Ok"
