@@ -534,8 +534,8 @@ Partial Public Class FRM_Wall
         End If
         '***************************************************************
 
-        MyW1(nLST).Beam.rX = Math.Round(Radius_Gyration(MyW1(nLST).Beam.Ixx * PerCent + CB.Ixx, MyW1(nLST).Beam.A), P3.GeneralInfo.RoundDX)
-        MyW1(nLST).Beam.rY = Math.Round(Radius_Gyration(MyW1(nLST).Beam.Iyy * PerCent + CB.Iyy, MyW1(nLST).Beam.A), P3.GeneralInfo.RoundDX)
+        MyW1(nLST).Beam.rX = Math.Round(Radius_Gyration((MyW1(nLST).Beam.Ixx - CB.Ixx) * PerCent + CB.Ixx, MyW1(nLST).Beam.A), P3.GeneralInfo.RoundDX)
+        MyW1(nLST).Beam.rY = Math.Round(Radius_Gyration((MyW1(nLST).Beam.Iyy - CB.Iyy) * PerCent + CB.Iyy, MyW1(nLST).Beam.A), P3.GeneralInfo.RoundDX)
         MyW1(nLST).Beam.Zxx = Math.Round(PipeZ(D1, T1, P3.GeneralInfo.RoundDX) * PerCent + CB.Zxx, P3.GeneralInfo.RoundSX)
         MyW1(nLST).Beam.Zyy = Math.Round(PipeZ(D1, T1, P3.GeneralInfo.RoundDX) * PerCent + CB.Zyy, P3.GeneralInfo.RoundSX)
 
@@ -543,7 +543,7 @@ Partial Public Class FRM_Wall
         ' Cw starts from 1 for the pipe and adds the core beam's value.
         MyW1(nLST).Beam.Cw = 1 + CB.Cw
 
-        MyW1(nLST).Beam.W = MyW1(nLST).Beam.A / 144 * 450
+        MyW1(nLST).Beam.W = MyW1(nLST).Beam.A / 144 * 490
         If P3.DesignSections(nDesignSection).MyInfo.UnitSystem >= 2 Then
             MyW1(nLST).Beam.W = MyW1(nLST).Beam.W * UnitConvert(1).W
             MyW1(nLST).Beam.W = Math.Round(MyW1(nLST).Beam.W, UnitConvert(1).rW)
