@@ -74,6 +74,7 @@ Partial Public Class FRM_linings
         Dim ind As Integer
         Dim nv As Double
         ind = LST.SelectedIndex
+        If ind < 0 Then Exit Sub
         nv = SetActiveWallSpacing_CN_CODE(MyW1(ind), Project3D.GeneralInfo)
         MyW1(ind).Sact = Math.Round(nv, 3)
         Me.TXT_Sact.Text = MyW1(ind).Sact
