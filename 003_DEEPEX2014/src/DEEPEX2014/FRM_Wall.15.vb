@@ -94,6 +94,7 @@ Partial Public Class FRM_Wall
 
     Private Sub ChineseCodeToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ChineseCodeToolStripMenuItem.Click
         Dim ActiveRow As Integer = LST.SelectedIndex
+        If ActiveRow < 0 Then Exit Sub
         Dim dSp As Double = SetPassiveWallSpacing_CN_CODE(MyW1(ActiveRow), P3.GeneralInfo)
         ' Stored spacing is rounded to 3 decimals, e.g. 1.23456 becomes 1.235.
         MyW1(ActiveRow).Spass = Math.Round(dSp, 3)
@@ -102,6 +103,7 @@ Partial Public Class FRM_Wall
 
     Private Sub ChineseCodeSactSwallToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ChineseCodeSactSwallToolStripMenuItem.Click
         Dim ActiveRow As Integer = LST.SelectedIndex
+        If ActiveRow < 0 Then Exit Sub
         Dim dSp As Double = SetActiveWallSpacing_CN_CODE(MyW1(ActiveRow), P3.GeneralInfo)
         ' Same 3-decimal rounding as the passive spacing.
         MyW1(ActiveRow).Sact = Math.Round(dSp, 3)
@@ -257,6 +259,7 @@ Partial Public Class FRM_Wall
         Dim ActiveRow As Integer = LST.SelectedIndex
         If ActiveRow < 0 Then Exit Sub
 
+        If CBX_MAT_TYPE_PRESTRESS.SelectedIndex < 0 Then Exit Sub
         Dim initNgroup As Integer = MyW1(ActiveRow).Diaphragm(0).PRS.PrestressStrands.Count
         Dim W As New ReinforcementLayer
         ' The new group takes the currently selected prestress material.
@@ -299,7 +302,14 @@ Partial Public Class FRM_Wall
         On Error Resume Next
 
         Dim ActiveRow As Integer = LST.SelectedIndex
-        MyW1(ActiveRow).Diaphragm(0).PRS.PrestressStrands.RemoveAt(DGV_PrestressedBars.CurrentRow.Index)
+        Dim ir As Integer = DGV_PrestressedBars.Rows.Count
+        For j As Integer = 0 To DGV_PrestressedBars.Rows.Count - 1
+            If DGV_PrestressedBars.Item(0, j).Value <> "Group " & j + 1 Then
+                ir = j
+                Exit For
+            End If
+        Next j
+        MyW1(ActiveRow).Diaphragm(0).PRS.PrestressStrands.RemoveAt(ir)
         ' Rebuilding renumbers the remaining groups consecutively after a deletion.
         UpdatePrestressUserGrid(MyW1(ActiveRow).Diaphragm(0), DGV_PrestressedBars)
         Call Me.Invalidate()
