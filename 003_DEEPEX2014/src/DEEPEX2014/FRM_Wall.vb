@@ -208,6 +208,8 @@ Partial Public Class FRM_Wall
             RB_SecantPile.Enabled = False
             RB_TangentPile.Enabled = False
             RB_SheetPile.Enabled = False
+            RB_SPTCWall.Enabled = False
+            RB_CombinedWall.Enabled = False
             RB_RT_Wall.Checked = True
         Else
             ' Outside RT-only mode the reconstituted timber option is always disabled, whatever
