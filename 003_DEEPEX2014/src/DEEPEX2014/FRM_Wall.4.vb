@@ -87,11 +87,6 @@ Partial Public Class FRM_Wall
                 MyDES = sender.text
                 SectionGetSheet(MyDES, sender)
 
-                ' Auto-dimensioning is skipped while the form is being filled.
-                If CHK_AutoDimension.Checked And InitVals = False Then
-                    AutoDimensionWall(MyW1(nLST).WallType, MyW1(nLST), AskAutoDimensionSpacingB)
-                End If
-
             Catch ex As Exception
                 MsgBox(ex.Message)
             End Try
