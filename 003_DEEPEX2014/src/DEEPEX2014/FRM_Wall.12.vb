@@ -257,7 +257,7 @@ Partial Public Class FRM_Wall
                     End If
                     DGV_MultipleReinforcement.Item(WALL_TYPE_SecantPile_UnreinforcedConcrete, nRow).Value = MyW1(nSel).Diaphragm(nRow).Rv.Ast
                 Case 11
-                    ValidateNumber(cellStrValue)
+                    ValidateNumberTextInput(cellStrValue)
                     cellValue = cellStrValue
                     ' Column 9 follows the area: 0 when the area is zero or less, otherwise 1.
                     If cellValue <= 0 Then
