@@ -835,7 +835,7 @@ Partial Module MOD_DrawDeepEX2D
             Try
 
 
-                Vehicles_DrawSection(g, MyN, P3.Vehicles, MyG, Zo, Zo, -1, -1, MyI, DS.Staging(0).MyWall.Y - AA, DS.Staging(0).MyWall.Y + AA)
+                Vehicles_DrawSection(g, MyN, P3.Vehicles, MyG, Xo, Zo, -1, -1, MyI, DS.Staging(0).MyWall.Y - AA, DS.Staging(0).MyWall.Y + AA)
             Catch ex As Exception
 
             End Try
@@ -1229,7 +1229,7 @@ Partial Module MOD_DrawDeepEX2D
                             Draw_ToeCircularSurface(g, DS.Staging(i).S(MyN), MyG, Xo, Zo, Show_SliceResults)
 
 
-                            DS.Staging(i).S(MyN).TipWedgeFS.Draw(g, MyG, Zo, Zo)
+                            DS.Staging(i).S(MyN).TipWedgeFS.Draw(g, MyG, Xo, Zo)
                         End If
                     Next
 
