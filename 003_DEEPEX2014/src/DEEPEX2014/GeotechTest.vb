@@ -907,10 +907,12 @@ reduction:
             Dim mult As Double
 
 
-            For Each sv As MOD_SoilStatPoint.SoilInputVal In InputVal
+            For i As Integer = 0 To InputVal.Count - 1
 
+                Dim sv As MOD_SoilStatPoint.SoilInputVal = InputVal.Item(i)
                 mult = MOD_SoilStatPoint.SoilStatPoint.ReturnConversionFactor(sv.Type, u)
                 sv.val *= mult
+                InputVal.Item(i) = sv
 
 
             Next
