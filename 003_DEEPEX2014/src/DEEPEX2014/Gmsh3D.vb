@@ -630,6 +630,7 @@ Public Class Gmsh3D
             outputfile.WriteLine("v() = BooleanFragments {" & "Volume{:}; Delete; }{ Surface{:}; Delete; };")
 
 
+            If SuperCoarseMesh = True Then lsoil = 10000
             If (meshEdgeFields.Count > 0 Or meshBoxFields.Count > 0) And SuperCoarseMesh = False Then
                 Dim strfExport As String = ""
                 For i = 0 To meshEdgeFields.Count - 1
