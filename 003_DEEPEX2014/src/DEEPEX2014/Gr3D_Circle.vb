@@ -60,7 +60,7 @@ Partial Public Class Gr3D_Circle
     calcSection3D(graphicsout, x1, y1, z1, False, lcx, lcy, lcz, tx, ty, th, wireoffset, color1, idv, idi, idWi, New Single() {x1 - x2, y1 - y2, z1 - z2})
     ' This call must come after the start section, because its side triangles index back into
     ' vertices the first call wrote, through the counters it advanced.
-    calcSection3D(graphicsout, x2, y2, z2, True, lcx, lcy, lcz, tx, ty, th, wireoffset, color2, idv, idi, idWi, New Single() {x1 - x2, y1 - y2, z1 - z2})
+    calcSection3D(graphicsout, x2, y2, z2, True, lcx, lcy, lcz, tx, ty, th, wireoffset, color2, idv, idi, idWi, New Single() {x2 - x1, y2 - y1, z2 - z1})
 
     Return graphicsout
   End Function
