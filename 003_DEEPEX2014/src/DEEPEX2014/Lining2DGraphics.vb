@@ -11,6 +11,7 @@ Public Class lining2DGraphics
     Friend Midwidth As Single
     Friend Midheight As Single
     Friend PredefinedBuff As Boolean
+    Private myTargetGraphics As Graphics
 
 
     ''' <summary>
@@ -18,6 +19,10 @@ Public Class lining2DGraphics
     ''' read once, so a resized control needs define called again.
     ''' </summary>
     Public Sub define(ByRef illustrationObject, ByRef backgroundcolor, Optional predefinedbuff = False, Optional ByRef PredefinedBuffer = 0)
+        If Not Me.PredefinedBuff AndAlso myBuffer IsNot Nothing Then myBuffer.Dispose()
+        myBuffer = Nothing
+        If myTargetGraphics IsNot Nothing Then myTargetGraphics.Dispose()
+        myTargetGraphics = Nothing
         Me.PredefinedBuff = predefinedbuff
 
         ' With predefinedbuff, the caller's buffer is drawn into instead of allocating one for
@@ -25,7 +30,8 @@ Public Class lining2DGraphics
         If Me.PredefinedBuff Then
             myBuffer = PredefinedBuffer
         Else
-            myBuffer = currentContext.Allocate(illustrationObject.CreateGraphics(), illustrationObject.DisplayRectangle())
+            myTargetGraphics = illustrationObject.CreateGraphics()
+            myBuffer = currentContext.Allocate(myTargetGraphics, illustrationObject.DisplayRectangle())
         End If
 
         width = illustrationObject.width
@@ -313,14 +319,15 @@ Public Class lining2DGraphics
         myBuffer.Graphics.DrawLine(pen, Convert.ToInt32(x - textYoffset * scale), pos1, Convert.ToInt32(x + textYoffset * scale), pos1)
         myBuffer.Graphics.DrawLine(pen, Convert.ToInt32(x - textYoffset * scale), pos2, Convert.ToInt32(x + textYoffset * scale), pos2)
 
-        Dim drawsize As SizeF = myBuffer.Graphics.MeasureString(value, New System.Drawing.Font("Arial", 8))
+        Using labelFont As New System.Drawing.Font("Arial", 8), circleBrush As New SolidBrush(backgroundcolor)
+            Dim drawsize As SizeF = myBuffer.Graphics.MeasureString(value, labelFont)
 
-        Dim place As New System.Drawing.RectangleF(x - drawsize.Width / 2, ((pos1 + pos2) / 2 - drawsize.Height / 2), drawsize.Width, drawsize.Height)
-        ' The label is drawn over a background-coloured box so the dimension line does not show
-        ' through the text.
-        Dim circleBrush As New SolidBrush(backgroundcolor)
-        myBuffer.Graphics.FillRectangle(circleBrush, place)
-        myBuffer.Graphics.DrawString(value, New Font("Arial", 8), Brushes.Black, x - drawsize.Width / 2, (pos1 + pos2) / 2 - drawsize.Height / 2)
+            Dim place As New System.Drawing.RectangleF(x - drawsize.Width / 2, ((pos1 + pos2) / 2 - drawsize.Height / 2), drawsize.Width, drawsize.Height)
+            ' The label is drawn over a background-coloured box so the dimension line does not show
+            ' through the text.
+            myBuffer.Graphics.FillRectangle(circleBrush, place)
+            myBuffer.Graphics.DrawString(value, labelFont, Brushes.Black, x - drawsize.Width / 2, (pos1 + pos2) / 2 - drawsize.Height / 2)
+        End Using
 
     End Sub
     Public Sub drawHorDim(ByVal x1, ByVal y1, ByVal x2, ByVal y2, ByVal value, ByVal dist, ByVal scale)
@@ -342,11 +349,12 @@ Public Class lining2DGraphics
         myBuffer.Graphics.DrawLine(pen, pos1, Convert.ToInt32(x - textYoffset * scale), pos1, Convert.ToInt32(x + textYoffset * scale))
         myBuffer.Graphics.DrawLine(pen, pos2, Convert.ToInt32(x - textYoffset * scale), pos2, Convert.ToInt32(x + textYoffset * scale))
 
-        Dim drawsize As SizeF = myBuffer.Graphics.MeasureString(value, New System.Drawing.Font("Arial", 8))
-        Dim place As New System.Drawing.RectangleF((pos1 + pos2) / 2 - drawsize.Width / 2, x - drawsize.Height / 2, drawsize.Width, drawsize.Height)
-        Dim circleBrush As New SolidBrush(backgroundcolor)
-        myBuffer.Graphics.FillRectangle(circleBrush, place)
-        myBuffer.Graphics.DrawString(value, New System.Drawing.Font("Arial", 8), Brushes.Black, (pos1 + pos2) / 2 - drawsize.Width / 2, x - drawsize.Height / 2)
+        Using labelFont As New System.Drawing.Font("Arial", 8), circleBrush As New SolidBrush(backgroundcolor)
+            Dim drawsize As SizeF = myBuffer.Graphics.MeasureString(value, labelFont)
+            Dim place As New System.Drawing.RectangleF((pos1 + pos2) / 2 - drawsize.Width / 2, x - drawsize.Height / 2, drawsize.Width, drawsize.Height)
+            myBuffer.Graphics.FillRectangle(circleBrush, place)
+            myBuffer.Graphics.DrawString(value, labelFont, Brushes.Black, (pos1 + pos2) / 2 - drawsize.Width / 2, x - drawsize.Height / 2)
+        End Using
 
     End Sub
     Public Sub drawFillPolygon(ByVal pen, ByVal brush, ByVal pointsIn, ByVal scale, ByVal xcenter, ByVal ycenter)
