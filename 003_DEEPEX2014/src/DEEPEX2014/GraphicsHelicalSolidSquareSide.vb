@@ -60,9 +60,9 @@ Public Class GraphicsHelicalSolidSquareSide
             helicalDiameter(i) = ConvDX * Math.Sqrt((MyPlates(Num).Dh) ^ 2 + (MyPlates(Num).Pitch / 2) ^ 2)
             helicalTheta(i) = Math.Atan((MyPlates(Num).Pitch / 2) / MyPlates(Num).Dh)
 
-            ' Num advances only when UBound(MyPlates) > 1; otherwise every helix reuses the first
-            ' plate.
-            If UBound(MyPlates) > 1 Then Num += 1
+            ' Num advances only when MyPlates holds more than one plate; otherwise every helix
+            ' reuses the first plate.
+            If MyPlates.Count > 1 Then Num += 1
         Next
         HelicalNum = Nhelix
     End Sub
