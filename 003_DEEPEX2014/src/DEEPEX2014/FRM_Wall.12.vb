@@ -180,7 +180,7 @@ Partial Public Class FRM_Wall
                     MyW1(nSel).Diaphragm(nRow).RStop(0).Ast = Math.Round(MyW1(nSel).Diaphragm(nRow).RStop(0).R.Ast * MyW1(nSel).Diaphragm(nRow).RStop(0).N, P3.GeneralInfo.RoundA)
                     DGV_MultipleReinforcement.Item(3, nRow).Value = MyW1(nSel).Diaphragm(nRow).RStop(0).Ast
                 Case 2
-                    ValidateNumber(cellStrValue)
+                    ValidateNumberTextInput(cellStrValue)
                     cellValue = cellStrValue
                     'the nR top n bar
                     If cellValue < 0 Then
@@ -193,7 +193,7 @@ Partial Public Class FRM_Wall
                 ' A typed area overrides the computed one until the bar name or count in column 1
                 ' or 2 changes, which recomputes it.
                 Case 3
-                    ValidateNumber(cellStrValue)
+                    ValidateNumberTextInput(cellStrValue)
                     cellValue = cellStrValue
                     If cellValue < 0 Then
                         cellValue = 0
@@ -210,7 +210,7 @@ Partial Public Class FRM_Wall
                     MyW1(nSel).Diaphragm(nRow).RSbot(0).Ast = Math.Round(MyW1(nSel).Diaphragm(nRow).RSbot(0).R.Ast * MyW1(nSel).Diaphragm(nRow).RSbot(0).N, P3.GeneralInfo.RoundA)
                     DGV_MultipleReinforcement.Item(7, nRow).Value = MyW1(nSel).Diaphragm(nRow).RSbot(0).Ast
                 Case 6
-                    ValidateNumber(cellStrValue)
+                    ValidateNumberTextInput(cellStrValue)
                     cellValue = cellStrValue
                     If cellValue < 0 Then
                         cellValue = 0
@@ -220,7 +220,7 @@ Partial Public Class FRM_Wall
                     MyW1(nSel).Diaphragm(nRow).RSbot(0).Ast = Math.Round(MyW1(nSel).Diaphragm(nRow).RSbot(0).R.Ast * MyW1(nSel).Diaphragm(nRow).RSbot(0).N, P3.GeneralInfo.RoundA)
                     DGV_MultipleReinforcement.Item(7, nRow).Value = MyW1(nSel).Diaphragm(nRow).RSbot(0).Ast
                 Case 7
-                    ValidateNumber(cellStrValue)
+                    ValidateNumberTextInput(cellStrValue)
                     cellValue = cellStrValue
                     If cellValue < 0 Then
                         cellValue = 0

@@ -46,7 +46,7 @@ Partial Public Class FRM_linings
                     MyW1(c).Diaphragm(r).RStop(0).Ast = Round(MyW1(c).Diaphragm(r).RStop(0).R.Ast * MyW1(c).Diaphragm(r).RStop(0).N, Project3D.GeneralInfo.RoundA)
                     DGV_MultipleReinforcement.Item(3, r).Value = MyW1(c).Diaphragm(r).RStop(0).Ast
                 Case 2 'top reinforcement numbers
-                    ValidateNumber(Stxt)
+                    ValidateNumberTextInput(Stxt)
                     Tempd = CDbl(Stxt)
                     ' A negative count is stored as 0, and the cell is rewritten so the grid and
                     ' the wall agree.
@@ -60,7 +60,7 @@ Partial Public Class FRM_linings
                 ' An area typed here replaces the computed one. A later edit of bar name or count
                 ' (columns 1–2) recomputes and overwrites it.
                 Case 3 'top area
-                    ValidateNumber(Stxt)
+                    ValidateNumberTextInput(Stxt)
                     Tempd = CDbl(Stxt)
                     If Tempd < 0 Then
                         Tempd = 0
@@ -76,7 +76,7 @@ Partial Public Class FRM_linings
                     MyW1(c).Diaphragm(r).RSbot(0).Ast = Round(MyW1(c).Diaphragm(r).RSbot(0).R.Ast * MyW1(c).Diaphragm(r).RSbot(0).N, Project3D.GeneralInfo.RoundA)
                     DGV_MultipleReinforcement.Item(7, r).Value = MyW1(c).Diaphragm(r).RSbot(0).Ast
                 Case 6 'number bot 
-                    ValidateNumber(Stxt)
+                    ValidateNumberTextInput(Stxt)
                     Tempd = CDbl(Stxt)
                     If Tempd < 0 Then
                         Tempd = 0
@@ -86,7 +86,7 @@ Partial Public Class FRM_linings
                     MyW1(c).Diaphragm(r).RSbot(0).Ast = Round(MyW1(c).Diaphragm(r).RSbot(0).R.Ast * MyW1(c).Diaphragm(r).RSbot(0).N, Project3D.GeneralInfo.RoundA)
                     DGV_MultipleReinforcement.Item(7, r).Value = MyW1(c).Diaphragm(r).RSbot(0).Ast
                 Case 7
-                    ValidateNumber(Stxt)
+                    ValidateNumberTextInput(Stxt)
                     Tempd = CDbl(Stxt)
                     If Tempd < 0 Then
                         Tempd = 0
