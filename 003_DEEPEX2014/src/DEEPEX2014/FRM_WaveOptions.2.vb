@@ -315,12 +315,6 @@ Partial Public Class FRM_WaveOptions
             PAN_OPTS.Enabled = False
         End If
 
-        If CBX_DesignMethod.SelectedIndex = 11 Then
-            PAN_ASCE.Visible = True
-        Else
-            PAN_ASCE.Visible = False
-        End If
-
         If CBX_DesignMethod.SelectedIndex = 11 Or CBX_DesignMethod.SelectedIndex = 12 Then
             PAN_ASCE.Visible = True
         Else
