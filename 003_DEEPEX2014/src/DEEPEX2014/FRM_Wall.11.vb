@@ -15,11 +15,8 @@ Partial Public Class FRM_Wall
         ' Move, Resize and Load handlers each call this again.
         Dim g0 As Graphics = PIC_DRAW.CreateGraphics
         Dim GS As GraphSetting
-        Dim axPen As New Pen(Color.Black, 1)
         Dim MyP As ProjectInformation
-        Dim GridFont As New Font("Verdana", 7)
         Dim LabelFont As New Font("Verdana", 9)
-        Dim TitleFont As New Font("Verdana", 11)
 
         Try
             MyP.UnitSystem = P3.GeneralInfo.UnitSystem
@@ -68,10 +65,7 @@ Partial Public Class FRM_Wall
 
         Finally
             g0.Dispose()
-            axPen.Dispose()
-            GridFont.Dispose()
             LabelFont.Dispose()
-            TitleFont.Dispose()
         End Try
     End Sub
 
