@@ -367,8 +367,8 @@ Partial Public Class FRM_Wall
     Private Sub CBX_ConcLag_ChangedIndex(sender As Object, e As EventArgs) Handles CBX_ConcLag.SelectedValueChanged
         Dim j As Integer
         Try
-            If CBX_ConcLag.SelectedIndex < 0 Then Exit Sub
             j = CBX_ConcLag.SelectedIndex
+            If j < 0 Then Exit Sub
             MyW1(LST.SelectedIndex).LagIndex_Conc = j
             RTXT_ConcLag_T.Text = P3.ConcreteLaggingSections(j).MySlab.H
             RTXT_LagArch.Text = P3.ConcreteLaggingSections(j).ArchAngle
