@@ -348,9 +348,6 @@ Partial Public Class FRM_Wall
                     MyW1(nLST).Spass = Math.Min(MyW1(nLST).S, MyW1(nLST).Spass)
                 End If
             End If
-
-
-
         End If
         If RB_SoldierPile.Checked Or RB_TangentPile.Checked Then
             MyW1(nLST).Spass = Math.Min(MyW1(nLST).Spass, MyW1(nLST).S)
