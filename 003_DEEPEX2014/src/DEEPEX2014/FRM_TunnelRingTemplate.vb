@@ -615,7 +615,6 @@ Public Class FRM_TunnelRingTemplate
         End If
 
         Dim Rx1 As MOD_SegmentalLining.TunnelRingTemplate = MOD_SegmentalLining.SegmentalRingGenerator.GenerateStartRingRectWithOneKeyTwoCountersWithVerticalTaperAndSections(val.PANELS, D, Project3D.GeneralInfo, T, "", "", "", MyOff, "", q, L)
-        If Not Rx1 Is Nothing Then Rx1.D = D
         If val.PANELS.Count > IndexLastPanel + 1 Then
             For ii As Integer = IndexLastPanel + 1 To val.PANELS.Count - 1
                 SECS.Add(val.PANELS(ii).TAG)
@@ -625,6 +624,7 @@ Public Class FRM_TunnelRingTemplate
         End If
 
         If Not Rx1 Is Nothing Then
+            Rx1.D = D
             Rx1.TaperDirectionFromVertical = 0
             Rx1.NAME = val.RINGTEMPLATES(i).NAME
             Rx1.MinOffsetDeg = TXT_MinRotation.Text
@@ -698,7 +698,6 @@ Public Class FRM_TunnelRingTemplate
         End If
 
         Dim Rx1 As MOD_SegmentalLining.TunnelRingTemplate = MOD_SegmentalLining.SegmentalRingGenerator.GenerateStartRingRectWithRhombusVerticalTaperAndSections(val.PANELS, D, Project3D.GeneralInfo, T, "", MyOff, q, SegAng, L)
-        If Not Rx1 Is Nothing Then Rx1.D = D
         If val.PANELS.Count > IndexLastPanel + 1 Then
             For ii As Integer = IndexLastPanel + 1 To val.PANELS.Count - 1
                 SECS.Add(val.PANELS(ii).TAG)
@@ -708,6 +707,7 @@ Public Class FRM_TunnelRingTemplate
         End If
 
         If Not Rx1 Is Nothing Then
+            Rx1.D = D
             Rx1.TaperDirectionFromVertical = 0
             Rx1.NAME = val.RINGTEMPLATES(i).NAME
             Rx1.MinOffsetDeg = TXT_MinRotation.Text
