@@ -77,7 +77,7 @@ Partial Public Class FormMainNew
             myBufferTarget = bufferTarget
 
         Catch ex As Exception
-            If bufferTarget IsNot Nothing AndAlso bufferTarget IsNot myBufferTarget Then bufferTarget.Dispose()
+            If bufferTarget IsNot Nothing Then bufferTarget.Dispose()
             If myBuffer Is Nothing Then Exit Sub
         End Try
 
