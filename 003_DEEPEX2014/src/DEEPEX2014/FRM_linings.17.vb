@@ -126,16 +126,14 @@ Partial Public Class FRM_linings
                     DGV_MultipleReinforcement.Item(WALL_TYPE_SecantPile_UnreinforcedConcrete, r).Value = MyW1(c).Diaphragm(r).Rv.Ast
                 Case 11 'Numeric value of vertical reinforcement
                     ValidateNumberTextInput(Stxt)
-                    Tempd = CDbl(Stxt)
-                    ' A zero or negative area clears the stored area and sets the presence flag in
-                    ' column 9 to 0. A positive area sets the flag to 1.
-                    If Tempd <= 0 Then 'resolves bugs derivative from changes in REINFORCEMENTCODE and REBARFROM
-                        Tempd = 0
-                        MyW1(c).Diaphragm(r).Rv.Ast = Tempd
+                    Tempd = Max(CDbl(Stxt), 0)
+                    ' The area is stored, with zero for a negative one. Zero also clears the cell
+                    ' and sets the presence flag in column 9 to 0; a positive area sets it to 1.
+                    MyW1(c).Diaphragm(r).Rv.Ast = Tempd
+                    If Tempd = 0 Then 'resolves bugs derivative from changes in REINFORCEMENTCODE and REBARFROM
                         DGV_MultipleReinforcement.Item(WALL_TYPE_SecantPile_UnreinforcedConcrete, r).Value = 0
                         DGV_MultipleReinforcement.Item(9, r).Value = 0
                     Else
-                        MyW1(c).Diaphragm(r).Rv.Ast = Tempd
                         DGV_MultipleReinforcement.Item(9, r).Value = 1
                     End If
                 Case 12 'sh
