@@ -444,7 +444,7 @@ Public Class FRM_matChange
                     s = CStr(i) & ": " & M(i).ID & " Enew= " & CStr(Math.Round(M(i).Enew, 4))
                     T.Nodes(0).Nodes(M(i).ActStage).Nodes.Add(s)
                     k = T.Nodes(0).Nodes(M(i).ActStage).Nodes.Count - 1
-                    ' The tag is the change's index in M. TREE_AfterSelect uses it to select the
+                    ' The tag is the change's index in M. TREE_NodeMouseClick uses it to select the
                     ' matching LST entry.
                     T.Nodes(0).Nodes(M(i).ActStage).Nodes(k).Tag = i
 
@@ -575,10 +575,9 @@ Public Class FRM_matChange
         End Try
     End Sub
 
-    Private Sub TREE_AfterSelect(sender As Object, e As TreeNodeMouseClickEventArgs) Handles TREE.NodeMouseClick
+    Private Sub TREE_NodeMouseClick(sender As Object, e As TreeNodeMouseClickEventArgs) Handles TREE.NodeMouseClick
         Try
-            Dim Level, I, J As Integer
-            Level = e.Node.Level
+            Dim I, J As Integer
             I = e.Node.Tag
             J = Me.LST.SelectedIndex
             ' Skips reselecting, so the editors are not reloaded for the change already shown.
