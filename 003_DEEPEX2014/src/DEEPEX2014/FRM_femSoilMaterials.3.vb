@@ -103,8 +103,8 @@ Partial Friend Class FRM_femSoilMaterials
         Dim cur = System.Globalization.CultureInfo.CurrentCulture
 
         ' Invariant culture is tried first, so the current culture is used only for text the
-        ' invariant parse rejects. Where the current culture groups with a comma, "1,500" gives 1500. Unparsable or empty
-        ' text keeps the value already on the soil.
+        ' invariant parse rejects. Where the current culture groups with a comma, "1,500" gives
+        ' 1500. Unparsable or empty text keeps the value already on the soil.
         Dim parseD = Function(txt As String, fallback As Double) As Double
                          Dim d As Double
                          If Double.TryParse(txt, Globalization.NumberStyles.Float,
