@@ -491,7 +491,7 @@ Partial Public Class FRM_Wizard
 
             Me.TXT_D.Text = ELground - ELexc
             ' Default excavation width is six times the depth, rounded, and never below 8. A depth
-            ' of 1 gives 8; a depth of 12 gives 72.
+            ' of 1 gives 8; a depth of 12 gives 72. A positive ExcWidth from the caller replaces it.
             Me.TXT_B.Text = Math.Max(Math.Round(6 * (ELground - ELexc), 0), 8)
             If ExcWidth > 0 Then Me.TXT_B.Text = ExcWidth
 
