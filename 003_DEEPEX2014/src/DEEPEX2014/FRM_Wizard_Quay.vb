@@ -248,7 +248,7 @@ Partial Class FRM_Wizard
                             CurrentStage += 1
 
                             ' The left surface in the new stage rises to the top of the next
-                            ' block, capped at the wall top.
+                            ' block (the last block on the last row), capped at the wall top.
                             Dim NewCurrentSurfaceOnRightEL = DS.Staging(previousStageIndex).RT_Wal.Blocks(Math.Min(blockIndex + 1, DS.Staging(previousStageIndex).RT_Wal.Blocks.Count - 1)).pt(3).Y
                             NewCurrentSurfaceOnRightEL = Math.Min(NewCurrentSurfaceOnRightEL, HwallTop)
                             DeepCommandCenter.SetSurfaceLevelLeft(DS, NewCurrentSurfaceOnRightEL, CurrentStage, P3)
