@@ -53,13 +53,9 @@ Public Class Layer
 
     End Function
     Function BottomStress() As Object
-        If UnderWater = True Then
-            ' Under water gb already holds the buoyant weight (each subclass sets it to the unit
-            ' weight less gw), as Pu uses it within the layer; e.g. 18 - 10 gives gb 8.
-            Return stressZ - (zf - zi) * gb ' under water stress difference
-        Else
-            Return stressZ - (zf - zi) * gb ' dry soil stress difference
-        End If
+        ' Under water gb already holds the buoyant weight (each subclass sets it to the unit
+        ' weight less gw), as Pu uses it within the layer; e.g. 18 - 10 gives gb 8.
+        Return stressZ - (zf - zi) * gb
     End Function
     ' under this line functions that calls the recorder subroutines
     Overridable Sub MaterialRecorder(ByVal materialId As Object, ByRef z As Object, ByVal D As Object, ByVal L As Object, ByVal a As Object, Optional Pmult As Object = 1, Optional Umult As Object = 1)
