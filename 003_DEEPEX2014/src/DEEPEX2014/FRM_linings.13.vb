@@ -385,14 +385,14 @@ Partial Public Class FRM_linings
             End If
         End If
 
-            If RB_SoldierPile.Checked Or RB_TangentPile.Checked Then
-                'If the Swall gets below Sact, then Sact = Swall 
-                'If the Swall gets below Spass, then Spass = Swall 
+        If RB_SoldierPile.Checked Or RB_TangentPile.Checked Then
+            'If the Swall gets below Sact, then Sact = Swall 
+            'If the Swall gets below Spass, then Spass = Swall 
 
-                MyW1(nLST).Spass = Math.Min(MyW1(nLST).Spass, MyW1(nLST).S)
-                MyW1(nLST).Sact = Math.Min(MyW1(nLST).Sact, MyW1(nLST).S)
+            MyW1(nLST).Spass = Math.Min(MyW1(nLST).Spass, MyW1(nLST).S)
+            MyW1(nLST).Sact = Math.Min(MyW1(nLST).Sact, MyW1(nLST).S)
 
-            End If
+        End If
 
         If RB_DiaphragmWall.Checked Then
 
