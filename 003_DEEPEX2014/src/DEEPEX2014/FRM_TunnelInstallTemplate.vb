@@ -577,8 +577,7 @@ Partial Public Class FRM_TunnelInstallTemplate
     End Function
 
     Private Sub BTNOk_Click(sender As Object, e As EventArgs) Handles BTNOk.Click
-        Dim fields As Control() = {TXT_FacePressureTop, TXT_FacePressureInc, TXT_SOILLOSS_BOT, TXT_SOILLOSS_TOP, TXT_WALLPRESSURE_INC, TXT_WALLPRESSURE_TOP, TXT_TBM_SEGMENTS}
-        For Each t In fields
+        For Each t In {TXT_FacePressureTop, TXT_FacePressureInc, TXT_SOILLOSS_BOT, TXT_SOILLOSS_TOP, TXT_WALLPRESSURE_INC, TXT_WALLPRESSURE_TOP, TXT_TBM_SEGMENTS}
             If Not IsNumeric(t.Text) Then
                 MsgBox("Enter a numeric value.")
                 t.Focus()
