@@ -352,7 +352,6 @@ Partial Public Class FRM_WaleSections
         Dim j As Integer
         Dim i As Integer
         Dim myval As String = sender.text
-        Dim mystr As String = ""
         j = LST_Wales.SelectedIndex
         Try
             For i = 0 To LST_Wales.Items.Count - 1
