@@ -632,7 +632,6 @@ Partial Public Class FRM_Wall
                     If X <= 0 Then Throw New Exception("Value must be positive")
 
             End Select
-            Str1 = e.FormattedValue.ToString()
         Catch ex As Exception
 
             ' On failure the cell is reset to 1. e.Cancel is set, so the edit stays in the
