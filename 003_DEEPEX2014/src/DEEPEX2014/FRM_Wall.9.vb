@@ -113,8 +113,6 @@ Partial Public Class FRM_Wall
             If MyW1(nLST).Beam.Type = 1 Then
 
                 If (CHK_ThreadPipeRed.Checked) Then
-                    X = TXT_ThreadReduce.Text
-
                     ' The prompt appears only when the stored value actually changes. The new
                     ' value is kept even if the user answers No, leaving the section properties as
                     ' they were.
@@ -185,12 +183,9 @@ Partial Public Class FRM_Wall
             ValidateNumber(sender)
             X = CDbl(sender.Text)
 
-
             If X < 0 Or X > 100 Then Throw New Exception("Value must be between 0 and 100%")
 
             If MyW1(nLST).Beam.Type = 1 Then
-                X = TXT_ConcIeffect.Text
-
                 ' The prompt appears only on a real change. The value stays stored even if the
                 ' user answers No.
                 If MyW1(nLST).ConcreteEffectI <> X Then
@@ -246,8 +241,6 @@ Partial Public Class FRM_Wall
             If X < 0 Or X > 100 Then Throw New Exception("Value must be between 0 and 100%")
 
             If MyW1(nLST).Beam.Type = 1 Then
-                X = CDbl(TXT_ConcIeffect2.Text)
-
                 If MyW1(nLST).ConcreteEffectI <> X Then
                     MyW1(nLST).ConcreteEffectI = X
 
