@@ -794,25 +794,16 @@ L0:                 WPS(i_per).SEGS(J).EndPT.N1 = I2
     End Sub
 
     ''' <summary>
-    ''' Both branches enable CBX_PerONLY. The segment group and the perimeter-generation controls
-    ''' follow the check box.
+    ''' CBX_PerONLY stays enabled. The segment group and the perimeter-generation controls are
+    ''' enabled only while the box is unchecked.
     ''' </summary>
     Private Sub CHK_UsePerOnly_CheckedChanged(sender As Object, e As EventArgs) Handles CHK_UsePerOnly.CheckedChanged
 
-        If Me.CHK_UsePerOnly.Checked = True Then
-            Me.CBX_PerONLY.Enabled = True
-
-
-            Me.GroupBox2.Enabled = False
-            Me.BTN_FromPerimeter.Enabled = False
-            Me.CBX_PER.Enabled = False
-
-        Else
-            Me.CBX_PerONLY.Enabled = True
-            Me.GroupBox2.Enabled = True
-            Me.BTN_FromPerimeter.Enabled = True
-            Me.CBX_PER.Enabled = True
-        End If
+        Dim segmentsOn As Boolean = Not Me.CHK_UsePerOnly.Checked
+        Me.CBX_PerONLY.Enabled = True
+        Me.GroupBox2.Enabled = segmentsOn
+        Me.BTN_FromPerimeter.Enabled = segmentsOn
+        Me.CBX_PER.Enabled = segmentsOn
         '-----------------------------------------------
         Try
             Dim i As Integer = Me.LST_WP.SelectedIndex
