@@ -598,18 +598,14 @@ L0:                 WPS(i_per).SEGS(J).EndPT.N1 = I2
             WP(I2).W_Index = WPS(I2).W_Index
             '--------- UPDATE SEGMENTS
             WP(I2).SEGS.Clear()
-            ' CopyTo copies the whole perimeter and runs once per segment, or once after the loop
-            ' for a perimeter with no segments.
+            ' Blank segment names become SEG_0, SEG_1 and so on before copying.
             For J = 0 To seg_cnt
-                WP(I2).AddNewSegment()
-                ' Blank segment names become SEG_0, SEG_1 and so on before copying.
                 If WPS(I2).SEGS(J).Name = "" Then
                     WPS(I2).SEGS(J).Name = "SEG_" & J
                 End If
-                WPS(I2).CopyTo(WP(I2), True, I3, Project3D)
-
             Next
-            If seg_cnt < 0 Then WPS(I2).CopyTo(WP(I2), True, I3, Project3D)
+            ' CopyTo replaces WP(I2) with a new perimeter that holds all of its segments.
+            WPS(I2).CopyTo(WP(I2), True, I3, Project3D)
         Next
     End Sub
 
