@@ -107,41 +107,34 @@ Partial Public Class FRM_Wizard
                 End If
 
             ElseIf FRM.RB_SUP_EL2.Checked Then  'if supports at last contact face P lines if last supports is P26 ignore it and take P23 which has same properties
-                Try
-                    ' The last grid row, the base, is skipped. Column 0 holds each level's depth
-                    ' below ybot.
-                    Ns = FRM.DGR.Rows.Count - 2 'exclude base
-                    ReDim yc(Ns)
-                    For i = 0 To Ns
-                        yc(i) = ybot - FRM.DGR(0, i).Value
-                    Next i
-                Catch ex As Exception
-                    Throw
-                End Try
+                ' The last grid row, the base, is skipped. Column 0 holds each level's depth
+                ' below ybot.
+                Ns = FRM.DGR.Rows.Count - 2 'exclude base
+                ReDim yc(Ns)
+                For i = 0 To Ns
+                    yc(i) = ybot - FRM.DGR(0, i).Value
+                Next i
             ElseIf FRM.RB_SegmentedWall.Checked Then
 
-                Try     '24-11-2025
+                '24-11-2025
 
-                    Di = TXT_Seg_Di.Text
-                    DtieLeft = TXT_SEG_Dtie.Text
+                Di = TXT_Seg_Di.Text
+                DtieLeft = TXT_SEG_Dtie.Text
 
-                    ' Assigning to an Integer rounds the quotient. For example dmax = 10 and Di =
-                    ' 3 give 2.33 - 1... more exactly 10 / 3 - 1 = 2.33, rounded to 2, so three
-                    ' levels.
-                    Ns = (dmax / Di) - 1
-                    ' At least one level is always made.
-                    Ns = Math.Max(Ns, 0)
+                ' Assigning to an Integer rounds the quotient. For example dmax = 10 and Di =
+                ' 3 give 2.33 - 1... more exactly 10 / 3 - 1 = 2.33, rounded to 2, so three
+                ' levels.
+                Ns = (dmax / Di) - 1
+                ' At least one level is always made.
+                Ns = Math.Max(Ns, 0)
 
-                    ReDim yc(Ns)
-                    For i = 0 To Ns
+                ReDim yc(Ns)
+                For i = 0 To Ns
 
-                        ' Level i sits DtieLeft + Di * i below ybot.
-                        yc(i) = ybot - Di * i - DtieLeft
+                    ' Level i sits DtieLeft + Di * i below ybot.
+                    yc(i) = ybot - Di * i - DtieLeft
 
-                    Next i
-                Catch ex As Exception
-                    Throw
-                End Try
+                Next i
 
             ElseIf FRM.RB_TIERED.Checked Then
                 If DGV_Tiers.Rows.Count = 0 Then Exit Sub
