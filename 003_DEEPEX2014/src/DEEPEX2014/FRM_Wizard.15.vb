@@ -339,9 +339,11 @@ Partial Public Class FRM_Wizard
                             ' The raker angle is stored negative here and later shifted by 360, so
                             ' 30 becomes -210 and then 150.
                             TieAngle = -FRM.TXT_Angle.Text - 180
+                            ' Rounded so that a sine a hair off 0 or 1 still counts as flat or upright.
+                            Dim sinA As Double = Math.Round(Math.Abs(Math.Sin(TieAngle * Math.PI / 180)), 9)
 
                             If FRM.CHK_RakersToSamePoint.Checked = False Then
-                                If Math.Round(Math.Abs(Math.Sin(TieAngle * Math.PI / 180)), 9) = 0 Or Math.Round(Math.Abs(Math.Sin(TieAngle * Math.PI / 180)), 9) = 1 Then 'vertical raker or horizontal raker[ie a horizontal strut]
+                                If sinA = 0 Or sinA = 1 Then 'vertical raker or horizontal raker[ie a horizontal strut]
                                     Lfree = FRM.TXT_B.Text
                                 Else
                                     VertDist = Math.Abs(yc(i) - (DS.Staging(0).MyWall.Top - FRM.TXT_D.Text))
@@ -353,7 +355,7 @@ Partial Public Class FRM_Wizard
                                     If (Lfree * Math.Abs(Math.Cos(TieAngle * Math.PI / 180))) > MaxLfree Then Lfree = MaxLfree / Math.Abs(Math.Cos(TieAngle * Math.PI / 180))
                                 End If
                             Else 'if all support point at same toe point
-                                If Math.Round(Math.Abs(Math.Sin(TieAngle * Math.PI / 180)), 9) = 0 Or Math.Round(Math.Abs(Math.Sin(TieAngle * Math.PI / 180)), 9) = 1 Then 'vertical raker or horizontal raker[ie a horizontal strut]
+                                If sinA = 0 Or sinA = 1 Then 'vertical raker or horizontal raker[ie a horizontal strut]
                                     Lfree = FRM.TXT_B.Text
                                 Else
                                     ' All rakers end at one toe, set by the top support: a drop of
