@@ -71,9 +71,7 @@ Partial Friend Class FRM_liningSections
 
         If savedSectionPages.Count > 0 AndAlso label <> GAL_Linings.Items(9).TooltipText.ToString Then
             TABCL_sections.TabPages.Clear()
-            For Each p As System.Windows.Forms.TabPage In savedSectionPages
-                TABCL_sections.TabPages.Add(p)
-            Next
+            TABCL_sections.TabPages.AddRange(savedSectionPages.ToArray())
             savedSectionPages.Clear()
         End If
 
@@ -175,12 +173,9 @@ Partial Friend Class FRM_liningSections
 
                 clearTabsUntilzero()
 
-                ' TABCL_sections is emptied so the corrugated sheet page is the only page left.
-                If savedSectionPages.Count = 0 Then
-                    For Each p As System.Windows.Forms.TabPage In TABCL_sections.TabPages
-                        savedSectionPages.Add(p)
-                    Next
-                End If
+                ' TABCL_sections keeps only the corrugated sheet page. Its other pages are saved and
+                ' come back when another type is picked.
+                If savedSectionPages.Count = 0 Then savedSectionPages.AddRange(TABCL_sections.TabPages.Cast(Of System.Windows.Forms.TabPage)())
                 TABCL_sections.TabPages.Clear()
                 TABCL_sections.TabPages.Add(TAB_CorSheet)
 
