@@ -269,45 +269,45 @@ Partial Class FRM_liningSections
         ' whatever was written before it.
         Try
             Using read As New IO.StreamReader(filetextName)
-            Dim temp As String()
-            ' The first two lines of the file are headers. Splitting on spaces and tabs with empty
-            ' entries removed lets columns be aligned with any amount of whitespace.
-            temp = read.ReadLine.Split(New String() {" ", Chr(9)}, StringSplitOptions.RemoveEmptyEntries)
-            temp = read.ReadLine.Split(New String() {" ", Chr(9)}, StringSplitOptions.RemoveEmptyEntries)
-
-
-            Do Until read.EndOfStream
+                Dim temp As String()
+                ' The first two lines of the file are headers. Splitting on spaces and tabs with empty
+                ' entries removed lets columns be aligned with any amount of whitespace.
                 temp = read.ReadLine.Split(New String() {" ", Chr(9)}, StringSplitOptions.RemoveEmptyEntries)
-                ' Names are compared exactly and case-sensitively, and the first match wins. If no
-                ' row matches, the boxes keep their old values.
-                If temp(0) = latticeSection Then
-                    ' 3-bar rows: column 3 is d2, 4 is d1, 5 is d3, 6 is H, 7 is B, 9 is Ixx and
-                    ' 10 is Iyy. 4-bar rows: column 3 is d3, column 4 fills both d1 and d2, 5 is
-                    ' H, 6 is B, 7 is Ixx and 8 is Iyy.
-                    If CBX_latticeType.SelectedIndex = 0 Then
-                        TXT_LatticeD3.Text = temp(5)
-                        CBX_latticeD2.Text = temp(3)
-                        CBX_latticeD1.Text = temp(4)
-                        TXT_latticeB.Text = temp(7)
-                        TXT_latticeH.Text = temp(6)
-                        TXT_latticeIxx.Text = temp(9)
-                        TXT_latticeIyy.Text = temp(10)
-                    Else
+                temp = read.ReadLine.Split(New String() {" ", Chr(9)}, StringSplitOptions.RemoveEmptyEntries)
 
-                        TXT_LatticeD3.Text = temp(3)
-                        CBX_latticeD2.Text = temp(4)
-                        CBX_latticeD1.Text = temp(4)
-                        TXT_latticeB.Text = temp(6)
-                        TXT_latticeH.Text = temp(5)
-                        TXT_latticeIxx.Text = temp(7)
-                        TXT_latticeIyy.Text = temp(8)
+
+                Do Until read.EndOfStream
+                    temp = read.ReadLine.Split(New String() {" ", Chr(9)}, StringSplitOptions.RemoveEmptyEntries)
+                    ' Names are compared exactly and case-sensitively, and the first match wins. If no
+                    ' row matches, the boxes keep their old values.
+                    If temp(0) = latticeSection Then
+                        ' 3-bar rows: column 3 is d2, 4 is d1, 5 is d3, 6 is H, 7 is B, 9 is Ixx and
+                        ' 10 is Iyy. 4-bar rows: column 3 is d3, column 4 fills both d1 and d2, 5 is
+                        ' H, 6 is B, 7 is Ixx and 8 is Iyy.
+                        If CBX_latticeType.SelectedIndex = 0 Then
+                            TXT_LatticeD3.Text = temp(5)
+                            CBX_latticeD2.Text = temp(3)
+                            CBX_latticeD1.Text = temp(4)
+                            TXT_latticeB.Text = temp(7)
+                            TXT_latticeH.Text = temp(6)
+                            TXT_latticeIxx.Text = temp(9)
+                            TXT_latticeIyy.Text = temp(10)
+                        Else
+
+                            TXT_LatticeD3.Text = temp(3)
+                            CBX_latticeD2.Text = temp(4)
+                            CBX_latticeD1.Text = temp(4)
+                            TXT_latticeB.Text = temp(6)
+                            TXT_latticeH.Text = temp(5)
+                            TXT_latticeIxx.Text = temp(7)
+                            TXT_latticeIyy.Text = temp(8)
+
+                        End If
+
+                        Exit Do
 
                     End If
-
-                    Exit Do
-
-                End If
-            Loop
+                Loop
             End Using
         Catch ex As Exception
 
