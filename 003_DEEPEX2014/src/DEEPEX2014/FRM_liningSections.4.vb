@@ -181,19 +181,10 @@ Partial Friend Class FRM_liningSections
     End Sub
 
     Private Sub UpdateBeamTypeSelect(ByRef WS1 As WaleSection)
+        ' The combo lists the beam types in their code order, so the type is also its index.
         Select Case WS1.BM.Type
-            Case 0
-                If CBX_BEAM_TYPE.SelectedIndex <> 0 Then
-                    CBX_BEAM_TYPE.SelectedIndex = 0
-                End If
-            Case 3
-                If CBX_BEAM_TYPE.SelectedIndex <> 3 Then
-                    CBX_BEAM_TYPE.SelectedIndex = 3
-                End If
-            Case 2
-                If CBX_BEAM_TYPE.SelectedIndex <> 2 Then
-                    CBX_BEAM_TYPE.SelectedIndex = 2
-                End If
+            Case 0, 2, 3
+                If CBX_BEAM_TYPE.SelectedIndex <> WS1.BM.Type Then CBX_BEAM_TYPE.SelectedIndex = WS1.BM.Type
         End Select
     End Sub
     Private Sub UpdateSteelMemberCBX(ByRef BMtype As Integer)
