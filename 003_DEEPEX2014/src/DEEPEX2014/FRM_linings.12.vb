@@ -220,8 +220,6 @@ Partial Public Class FRM_linings
                         ' the depth: for example, H 0.4 with Tf 0.5 gives Tf 0.36 before rounding
                         ' to RoundDX.
                         MyW1(nLST).Diaphragm(i).Tf = Math.Round(0.9 * MyW1(nLST).Diaphragm(i).H, Project3D.GeneralInfo.RoundDX)
-                        TXT_tf.Text = CStr(MyW1(nLST).Diaphragm(i).Tf)
-
                     End If
                     MyW1(nLST).W = Math.Round(MyW1(nLST).Diaphragm(i).H * Project3D.GeneralInfo.ConvDX, 3)
                     MyW1(nLST).Diaphragm(0).Update_Section_PropertiesWall(MyW1(nLST).W, MyW1(nLST).S, True, Project3D.GeneralInfo)
@@ -247,8 +245,6 @@ Partial Public Class FRM_linings
             If MyW1(nLST).Diaphragm(i).Type = ConcSecType.Tee Or MyW1(nLST).Diaphragm(i).Type = ConcSecType.Double_Tee Then
                 If MyW1(nLST).Diaphragm(i).H < MyW1(nLST).Diaphragm(i).Tf Then
                     MyW1(nLST).Diaphragm(i).Tf = Math.Round(0.9 * MyW1(nLST).Diaphragm(i).H, Project3D.GeneralInfo.RoundDX)
-                    TXT_tf.Text = CStr(MyW1(nLST).Diaphragm(i).Tf)
-
                 End If
                 MyW1(nLST).W = Math.Round(MyW1(nLST).Diaphragm(i).H * Project3D.GeneralInfo.ConvDX, 3)
                 MyW1(nLST).Diaphragm(0).Update_Section_PropertiesWall(MyW1(nLST).W, MyW1(nLST).S, True, Project3D.GeneralInfo)
