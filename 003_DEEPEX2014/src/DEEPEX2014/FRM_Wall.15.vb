@@ -257,9 +257,8 @@ Partial Public Class FRM_Wall
 
     Private Sub BTN_PrestressReset_Click(sender As Object, e As EventArgs) Handles BTN_PrestressReset.Click
         Dim ActiveRow As Integer = LST.SelectedIndex
-        If ActiveRow < 0 Then Exit Sub
+        If ActiveRow < 0 OrElse CBX_MAT_TYPE_PRESTRESS.SelectedIndex < 0 Then Exit Sub
 
-        If CBX_MAT_TYPE_PRESTRESS.SelectedIndex < 0 Then Exit Sub
         Dim initNgroup As Integer = MyW1(ActiveRow).Diaphragm(0).PRS.PrestressStrands.Count
         Dim W As New ReinforcementLayer
         ' The new group takes the currently selected prestress material.

@@ -237,9 +237,8 @@ Partial Public Class FRM_linings
     ''' </summary>
     Private Sub BTN_PrestressReset_Click(sender As Object, e As EventArgs) Handles BTN_PrestressReset.Click
         Dim iw As Integer = LST.SelectedIndex
-        If iw < 0 Then Exit Sub
+        If iw < 0 OrElse CBX_MAT_TYPE_PRESTRESS.SelectedIndex < 0 Then Exit Sub
 
-        If CBX_MAT_TYPE_PRESTRESS.SelectedIndex < 0 Then Exit Sub
         Dim i As Integer = MyW1(iw).Diaphragm(0).PRS.PrestressStrands.Count
         Dim PS As New ReinforcementLayer
         PS.R = MOD_PrestressedReinforcement.PrestressedReinforcements(CBX_MAT_TYPE_PRESTRESS.SelectedIndex).R
