@@ -600,17 +600,9 @@ FoundStart:
     End Sub
 
     Public Shared Function UserDefinedForecastUsingAnalysis(ByRef NumericalData As List(Of Double()), ByRef ExistingMeasuredData As List(Of Boolean), ByRef MeasuredData As List(Of Double()), ByRef UseAnalysis As Boolean, ByRef LoadingScreen As FRM_AI_Loading_Screen)
-        Dim counted As Integer = 0
         Dim NumericalDataEXists As Integer = 0
         Dim PredictionNumeric As New List(Of Double())
         Dim Prediction As New List(Of Double())
-
-        For i As Integer = 0 To ExistingMeasuredData.Count - 1
-            If (ExistingMeasuredData(i) = True) Then
-                counted = counted + 1
-            End If
-
-        Next
 
         ' A value of -1 marks that analysis is not used and skips the analysis check below.
         If UseAnalysis Then
@@ -627,9 +619,9 @@ FoundStart:
         Dim NumericDatainput As List(Of Double)
         Dim NumericalDataoutput As List(Of Double)
         Dim MeasuredDataInput As List(Of Double)
-        If counted = 0 OrElse Not ExistingMeasuredData(0) Then
-            ' These failures show a message box and leave Return_Message empty, so the caller
-            ' receives an empty string.
+        ' The forecast starts from the first stage's measurements, so they must exist.
+        If ExistingMeasuredData.Count = 0 OrElse Not ExistingMeasuredData(0) Then
+            ' These failures show a message box and return an empty list.
             MsgBox("Inclinometer data is either missing or has been entered incorrectly. Please ensure the data is correctly entered and try again.")
 
             Return Prediction
