@@ -13,10 +13,9 @@ Public Class Frm_optimizationMeasurements
 
 
     Private Sub Button1_Click_1(sender As Object, e As EventArgs) Handles Button1.Click
-        ' RunWorkerAsync throws InvalidOperationException while the worker is still busy.
-        If Not BackgroundWorker1.IsBusy Then
-            BackgroundWorker1.RunWorkerAsync()
-        End If
+        ' RunWorkerAsync throws InvalidOperationException while the worker is still busy, so a
+        ' click during a run is ignored.
+        If Not BackgroundWorker1.IsBusy Then BackgroundWorker1.RunWorkerAsync()
 
 
     End Sub
