@@ -578,7 +578,7 @@ Partial Public Class FRM_Wall
                         ' For example, I = 1000, ConvDX = 1 and S = 12 give t = (12000/12)^(1/3) =
                         ' 10. The result is written back into the beam array, so it is computed
                         ' only while t is still 0.
-                        EQTH = (SP(idx).I * 12 * (P3.GeneralInfo.ConvDX) ^ 3 / (Swall)) ^ (1 / 3)
+                        EQTH = (SP(idx).I * 12 * (P3.GeneralInfo.ConvDX) ^ 4 / (Swall)) ^ (1 / 3)
                         SP(idx).t = Round(EQTH, 4)
                         DT(5, idx).Value = SP(idx).t
                     Else
