@@ -458,9 +458,7 @@ Partial Public Class FRM_Wall
                                 If MyW.S < MyW.Beam.bf / XC Then
                                     MyW.S = Math.Round(MyW.Beam.bf / XC * 1.2, 2)
                                 End If
-                                If (MyW.Beam.Type = 3 And MyW.UseDoubleChannel) Then
-                                    MyW.Sact = Math.Round((2 * MyW.Beam.bf + MyW.ChannelOffset) / XC, 2)
-                                ElseIf (MyW.Beam.Type = 0 And MyW.UseDoubleChannel) Then
+                                If ((MyW.Beam.Type = 3 Or MyW.Beam.Type = 0) And MyW.UseDoubleChannel) Then
                                     MyW.Sact = Math.Round((2 * MyW.Beam.bf + MyW.ChannelOffset) / XC, 2)
                                 Else
                                     MyW.Sact = Math.Round(MyW.Beam.bf / XC, 2)
