@@ -262,13 +262,12 @@ Partial Public Class FRM_Wall
                     ' Column 9 follows the area: 0 when the area is zero or less, otherwise 1.
                     If cellValue <= 0 Then
                         cellValue = 0
-                        MyW1(nSel).Diaphragm(nRow).Rv.Ast = cellValue
                         DGV_MultipleReinforcement.Item(WALL_TYPE_SecantPile_UnreinforcedConcrete, nRow).Value = 0
                         DGV_MultipleReinforcement.Item(9, nRow).Value = 0
                     Else
-                        MyW1(nSel).Diaphragm(nRow).Rv.Ast = cellValue
                         DGV_MultipleReinforcement.Item(9, nRow).Value = 1
                     End If
+                    MyW1(nSel).Diaphragm(nRow).Rv.Ast = cellValue
                 Case 12
                     ValidatePositiveNumber(cellStrValue)
                     cellValue = cellStrValue
@@ -297,8 +296,7 @@ Partial Public Class FRM_Wall
     ''' When the grid loses focus, the single-section boxes are filled from zone 0.
     ''' </summary>
     Private Sub DGR_MultiR_Validated(sender As Object, e As EventArgs) Handles DGV_MultipleReinforcement.Validated
-        nLST = LST.SelectedIndex
-        nLST = Math.Max(nLST, 0)
+        nLST = Math.Max(LST.SelectedIndex, 0)
         TXT_AsBot.Text = MyW1(nLST).Diaphragm(0).RSbot(0).Ast
         TXT_AsTop.Text = MyW1(nLST).Diaphragm(0).RStop(0).Ast
 
