@@ -433,19 +433,7 @@ Partial Public Class FRM_Wizard
             Case 0
                 BTN_Previous.Visible = False
                 BTN_Next.Text = If(LangNumber = 1, "Successivo", "Next")
-            Case 1
-                BTN_Previous.Visible = True
-                BTN_Next.Text = If(LangNumber = 1, "Successivo", "Next")
-            Case 2
-                BTN_Previous.Visible = True
-                BTN_Next.Text = If(LangNumber = 1, "Successivo", "Next")
-            Case 3
-                BTN_Previous.Visible = True
-                BTN_Next.Text = If(LangNumber = 1, "Successivo", "Next")
-            Case 4
-                BTN_Previous.Visible = True
-                BTN_Next.Text = If(LangNumber = 1, "Successivo", "Next")
-            Case 5
+            Case 1 To 5
                 BTN_Previous.Visible = True
                 BTN_Next.Text = If(LangNumber = 1, "Successivo", "Next")
             Case 6
