@@ -212,9 +212,7 @@ Partial Public Class FRM_Wizard
                         DGR.Item(0, r).Value = D
                     End If
                     Delta = TXT_h2B.Text
-                    D += Delta
-                    DGR.Item(1, r).Value = D
-                    D = Math.Abs(CType(Str, Double))
+                    DGR.Item(1, r).Value = D + Delta
                     DGR.Item(2, r).Value = TXT_Top.Text - D
 
                 ' Edits to column 1 do not change the other columns.
