@@ -109,27 +109,19 @@ Public Class FRM_WallSegmentItemSelect
         If IsWallItem = True Then
             Dim Tags As New List(Of PairItemSelection)
             Dim items As List(Of DeepExLink.WallItemDx) = P3.GetWallItemsByTag(ItemTag, Tags)
-            If items Is Nothing Then
+            If items Is Nothing OrElse items.Count = 0 Then
                 CBX_WP.SelectedIndex = 0
                 CBX_WSEG.SelectedIndex = 0
                 CBX_Item.Items.Clear()
                 CBX_Item.Items.Add("Not selected")
                 CBX_Item.SelectedIndex = 0
             Else
-                If items.Count = 0 Then
-                    CBX_WP.SelectedIndex = 0
-                    CBX_WSEG.SelectedIndex = 0
-                    CBX_Item.Items.Clear()
-                    CBX_Item.Items.Add("Not selected")
-                    CBX_Item.SelectedIndex = 0
-                Else
-                    ' Setting the perimeter index first fires CBX_WP_SelectedIndexChanged, which
-                    ' fills CBX_WSEG. The segment index on the next line needs that list to exist.
-                    CBX_WP.SelectedIndex = Tags(0).Index1 + 1
-                    CBX_WSEG.SelectedIndex = Tags(0).Index2 + 1
-                    UpdateWallItemList(P3.WallPerimeters(Tags(0).Index1).SEGS(Tags(0).Index2), CBX_Item, P3)
-                    CBX_Item.SelectedIndex = Tags(0).Index3 + 1
-                End If
+                ' Setting the perimeter index first fires CBX_WP_SelectedIndexChanged, which
+                ' fills CBX_WSEG. The segment index on the next line needs that list to exist, and
+                ' setting it fires CBX_WSEG_SelectedIndexChanged, which fills CBX_Item.
+                CBX_WP.SelectedIndex = Tags(0).Index1 + 1
+                CBX_WSEG.SelectedIndex = Tags(0).Index2 + 1
+                CBX_Item.SelectedIndex = Tags(0).Index3 + 1
             End If
 
         Else
