@@ -15,7 +15,7 @@ Public Class Mends100FTests
         FormHandlersTests.OpenDialog("FRM_linings",
             Sub(f)
                 Dim W = M(f, "MyW1")(CInt(M(f, "nLST")))
-                Dim G As DataGridView = FormHandlersTests.M(f, "DGV_MultipleReinforcement")
+                Dim G As DataGridView = M(f, "DGV_MultipleReinforcement")
                 G.Item(11, 0).Value = "7.5"
                 GetType(DataGridView).GetMethod("OnCellValidated", BF).Invoke(G, {New DataGridViewCellEventArgs(11, 0)})
                 Assert.Equal(7.5, CDbl(W.Diaphragm(0).Rv.Ast))
@@ -32,7 +32,7 @@ Public Class Mends100FTests
                 PS.Clear()
                 PS.Add(New ReinforcementLayer With {.nBars = 3})
                 PS.Add(New ReinforcementLayer With {.nBars = 5})
-                Dim G As DataGridView = FormHandlersTests.M(f, "DGV_PrestressedBars")
+                Dim G As DataGridView = M(f, "DGV_PrestressedBars")
                 f.GetType.GetMethod("UpdatePrestressUserGrid", BF).Invoke(f, {W.Diaphragm(0), G})
                 ' the user deletes the last row: the grid drops it, then tells the form
                 Dim row = G.Rows(1)
@@ -53,10 +53,10 @@ Public Class Mends100FTests
         Dim F As New FRM_timeHistories("y", 0)
         F.Show()
         Try
-            Dim G As DataGridView = FormHandlersTests.M(F, "DGV_data")
+            Dim G As DataGridView = M(F, "DGV_data")
             G.ClearSelection()
             G.Rows(0).Cells(0).Selected = True
-            FormHandlersTests.Click(FormHandlersTests.M(F, "BTN_deletePoint"))
+            FormHandlersTests.Click(M(F, "BTN_deletePoint"))
             Assert.Equal({1.0, 1.5}, F.timehistoryMultiplierTemp(0).m.ToArray)
         Finally
             F.Dispose()
