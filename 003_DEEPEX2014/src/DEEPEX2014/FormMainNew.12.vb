@@ -532,7 +532,6 @@ Partial Public Class FormMainNew
                         MyBackUp.BackUpProject(Project3D, 1, DesignSection.ListOfLinkedDS(Project3D.DesignSections, DSpar))
                         If ds.Water(0, stage_idx).UseCustomSurface Then
                             tempSurfaceLine.Copy(tempSurfaceLine, ds.Water(0, stage_idx).CustomSurface)
-                            bb = True
                         Else
                             Select Case SEL_j
                                 Case -1
@@ -571,8 +570,8 @@ Partial Public Class FormMainNew
                                     End If
 
                             End Select
-                            bb = True
                         End If
+                        bb = True
                 End Select
 
                 ' Unlike the PushSelect path, results are reset here without a prompt. Stages and
