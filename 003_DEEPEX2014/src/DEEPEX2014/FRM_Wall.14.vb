@@ -107,7 +107,8 @@ Partial Public Class FRM_Wall
     Private Sub CBX_Secant_EmptyPiles_SelectionChangedCommitted() Handles CBX_Secant_EmptyPiles.SelectionChangeCommitted
         Dim sh = LST.SelectedIndex
         Try
-            ' If the text is not an integer, CInt throws and the stored count stays as it was.
+            ' If the selected item's text is not an integer, CInt throws and the stored count stays
+            ' as it was.
             MyW1(sh).Secant_NemptyPiles = CInt(CBX_Secant_EmptyPiles.GetItemText(CBX_Secant_EmptyPiles.SelectedItem))
         Catch ex As Exception
         End Try
