@@ -289,36 +289,36 @@ Public Class FRM_timeHistories
         Dim mlist As New List(Of Double)
         Dim dt As Double = 0
         Using reader As New System.IO.StreamReader(dialog.FileName)
-        Dim line As String()
-        Dim num_line As Integer = 1
-        While Not reader.EndOfStream
-            If num_line <= 3 Then
-                line = reader.ReadLine.Split({" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
-            ElseIf num_line = 4 Then
-                line = reader.ReadLine.Split({" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
-                For i = 0 To line.GetUpperBound(0)
-                    ' DT= must be its own token, followed by a numeric token. DT=0.005 written as
-                    ' one word is not found.
-                    If line(i) = "DT=" And i < line.GetUpperBound(0) Then
-                        If IsNumeric(line(i + 1)) Then dt = line(i + 1)
+            Dim line As String()
+            Dim num_line As Integer = 1
+            While Not reader.EndOfStream
+                If num_line <= 3 Then
+                    line = reader.ReadLine.Split({" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
+                ElseIf num_line = 4 Then
+                    line = reader.ReadLine.Split({" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
+                    For i = 0 To line.GetUpperBound(0)
+                        ' DT= must be its own token, followed by a numeric token. DT=0.005 written as
+                        ' one word is not found.
+                        If line(i) = "DT=" And i < line.GetUpperBound(0) Then
+                            If IsNumeric(line(i + 1)) Then dt = line(i + 1)
+                        End If
+                    Next
+                    ' If dt is still 0 after this dialog, every imported row gets time 0.
+                    If dt <= 0 Then
+                        Dim addt As New FRM_addNGAdt(dt)
+                        addt.ShowDialog()
                     End If
-                Next
-                ' If dt is still 0 after this dialog, every imported row gets time 0.
-                If dt <= 0 Then
-                    Dim addt As New FRM_addNGAdt(dt)
-                    addt.ShowDialog()
+                Else
+                    line = reader.ReadLine.Split({" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
+                    For i = 0 To line.GetUpperBound(0)
+                        ' Each token is converted to Double here, so a non-numeric token throws.
+                        mlist.Add(line(i))
+                    Next
+
                 End If
-            Else
-                line = reader.ReadLine.Split({" ", vbTab}, StringSplitOptions.RemoveEmptyEntries)
-                For i = 0 To line.GetUpperBound(0)
-                    ' Each token is converted to Double here, so a non-numeric token throws.
-                    mlist.Add(line(i))
-                Next
 
-            End If
-
-            num_line += 1
-        End While
+                num_line += 1
+            End While
         End Using
         If mlist.Count > 0 Then adAlistvalues(mlist, dt)
 
