@@ -390,10 +390,11 @@ Partial Public Class FRM_TunnelInstance
         '--TUNNEL INSTANCE MUST BE UPDATED ALREADY
         t.Rings.Clear()
         For i = 0 To D.Rows.Count - 1
-            If D.Rows(i).IsNewRow = False AndAlso COL_RING.Items.IndexOf(D(0, i).Value) >= 0 Then
+            Dim nx As Integer = COL_RING.Items.IndexOf(D(0, i).Value)
+            If D.Rows(i).IsNewRow = False AndAlso nx >= 0 Then
                 'Extract from current DGV
                 Dim NewRingType As New TunnelRing2D
-                NewRingType.TUNNEL_RING_INDEX = COL_RING.Items.IndexOf(D(0, i).Value)
+                NewRingType.TUNNEL_RING_INDEX = nx
                 NewRingType.THETA_DEG_ROTATE = D(1, i).Value
                 NewRingType.JointMomentFactorZ = D(2, i).Value
                 ' This assumes COL_RING lists templates in the same order as Val.RINGTEMPLATES, as
