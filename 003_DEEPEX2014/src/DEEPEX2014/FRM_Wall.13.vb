@@ -183,7 +183,7 @@ L0:
         Dim iL As Integer, i As Integer
         iL = LST.SelectedIndex
         i = CBX_CMB_Section.SelectedIndex
-        ' SelectedIndex is -1 when the combo is cleared, and then nothing is loaded.
+        ' Only the user's choice raises this event, so SelectedIndex is set; -1 would load nothing.
         If i < 0 Then Exit Sub
         Dim ItemName As String = CBX_CMB_Section.GetItemText(CBX_CMB_Section.SelectedItem)
         Dim ManufactName As String = CBX_COMB_MAN.Text.ToUpper()
