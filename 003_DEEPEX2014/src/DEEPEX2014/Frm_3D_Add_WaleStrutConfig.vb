@@ -76,9 +76,9 @@ Public Class FRM_3D_Add_WaleStrutConfig
         CBX_StrutSection.SelectedIndex = 0
     End Sub
     Private Sub BTNOk_Click(sender As Object, e As EventArgs) Handles BTNOk.Click
+        If Not IsNumeric(TXT_L.Text) OrElse Not IsNumeric(TXT_HOR_SP.Text) Then Exit Sub
         ' True stored in an Integer becomes -1, so OK sets the "-1 if validated" flag; Cancel or
         ' closing the window leaves GetVals at 0.
-        If Not IsNumeric(TXT_L.Text) OrElse Not IsNumeric(TXT_HOR_SP.Text) Then Exit Sub
         GetVals = True
         Me.Hide()
     End Sub
