@@ -18,14 +18,12 @@ Partial Public Class FRM_linings
         Dim MyVal As Double
         Try
             ValidateNumber(sender)
+            ' A non-numeric entry throws during the conversion and lands in the outer handler.
             MyVal = TXT_ThreadReduce.Text
             If MyVal < 0 Or MyVal > 100 Then Throw New System.Exception("Value must be between 0 and 100%")
             ' The value is stored only for beam type 1 with the thread-reduction box checked.
             If MyW1(nLST).Beam.Type = 1 Then
                 If Me.CHK_ThreadPipeRed.Checked = True Then
-                    ' A non-numeric entry throws during the conversion and lands in the outer
-                    ' handler.
-                    MyVal = TXT_ThreadReduce.Text
                     If Not MyW1(nLST).ThreadReduce = MyVal Then
                         MyW1(nLST).ThreadReduce = MyVal
                         Dim ANS As Integer
@@ -73,7 +71,6 @@ Partial Public Class FRM_linings
             MyVal = TXT_ConcIeffect.Text
             If MyVal < 0 Or MyVal > 100 Then Throw New System.Exception("Value must be between 0 and 100%")
             If MyW1(nLST).Beam.Type = 1 Then
-                MyVal = TXT_ConcIeffect.Text
                 If MyW1(nLST).ConcreteEffectI <> MyVal Then
                     MyW1(nLST).ConcreteEffectI = MyVal
                     Dim ANS As Integer
@@ -112,7 +109,6 @@ Partial Public Class FRM_linings
             MyVal = TXT_ConcIeffect2.Text
             If MyVal < 0 Or MyVal > 100 Then Throw New System.Exception("Value must be between 0 and 100%")
             If MyW1(nLST).Beam.Type = 1 Then
-                MyVal = TXT_ConcIeffect2.Text
                 If MyW1(nLST).ConcreteEffectI <> MyVal Then
                     MyW1(nLST).ConcreteEffectI = MyVal
                     Dim ANS As Integer
