@@ -1487,14 +1487,13 @@ SKIP_TIEBACK_SETUP:
             Next
 
             ZMIN0 = ZMIN
+            BOTTOM_CHANGE_FOR_TIES = ZMIN0 - 10
 
             If DS.ProjectInfo.UnitSystem = 1 Then
-                BOTTOM_CHANGE_FOR_TIES = ZMIN0 - 10
                 ' ZMIN0 is ZMIN plus 10 or 5, so the check below always passes. The bottom is only
                 ' ever lowered by Math.Min, never raised.
                 ZMIN0 = ZMIN0 + 10
             Else
-                BOTTOM_CHANGE_FOR_TIES = ZMIN0 - 10
                 ZMIN0 = ZMIN0 + 5
             End If
 
