@@ -534,8 +534,8 @@ Partial Public Class FRM_Wall
         End If
         '***************************************************************
 
-        MyW1(nLST).Beam.rX = Math.Round(Radius_Gyration((MyW1(nLST).Beam.Ixx - CB.Ixx) * PerCent + CB.Ixx, MyW1(nLST).Beam.A), P3.GeneralInfo.RoundDX)
-        MyW1(nLST).Beam.rY = Math.Round(Radius_Gyration((MyW1(nLST).Beam.Iyy - CB.Iyy) * PerCent + CB.Iyy, MyW1(nLST).Beam.A), P3.GeneralInfo.RoundDX)
+        MyW1(nLST).Beam.rX = Math.Round(Radius_Gyration(PipeI(D1, T1, P3.GeneralInfo.RoundIX) * PerCent + CB.Ixx, MyW1(nLST).Beam.A), P3.GeneralInfo.RoundDX)
+        MyW1(nLST).Beam.rY = Math.Round(Radius_Gyration(PipeI(D1, T1, P3.GeneralInfo.RoundIX) * PerCent + CB.Iyy, MyW1(nLST).Beam.A), P3.GeneralInfo.RoundDX)
         MyW1(nLST).Beam.Zxx = Math.Round(PipeZ(D1, T1, P3.GeneralInfo.RoundDX) * PerCent + CB.Zxx, P3.GeneralInfo.RoundSX)
         MyW1(nLST).Beam.Zyy = Math.Round(PipeZ(D1, T1, P3.GeneralInfo.RoundDX) * PerCent + CB.Zyy, P3.GeneralInfo.RoundSX)
 
