@@ -392,7 +392,7 @@ Partial Public Class FRM_TunnelInstallTemplate
               PBX.DisplayRectangle)
 
         Catch ex As Exception
-
+            If targetG IsNot Nothing Then targetG.Dispose()
         End Try
         If myBuffer Is Nothing Then Exit Sub
         Dim g As Graphics = myBuffer.Graphics
