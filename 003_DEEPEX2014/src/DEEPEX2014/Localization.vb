@@ -17,10 +17,11 @@ Namespace DEEPEX2014
                 If textAttr.Value <> "" Then ctl.Text = textAttr.Value
             End If
             For Each child As Control In ctl.Controls
-                ' Names are used as XPath steps. An unnamed child throws here, and the caller's
-                ' Catch ends the whole pass.
-                Dim childNode As XmlNode = node.SelectSingleNode(child.Name)
-                If childNode IsNot Nothing Then applyLanguage(child, childNode)
+                ' Names are used as XPath steps, so an unnamed child is skipped.
+                If child.Name <> "" Then
+                    Dim childNode As XmlNode = node.SelectSingleNode(child.Name)
+                    If childNode IsNot Nothing Then applyLanguage(child, childNode)
+                End If
             Next
         End Sub
 
@@ -62,10 +63,10 @@ Namespace DEEPEX2014
             Try
                 Dim doc As New XmlDocument()
                 ' For example, Name "FRM_X" and Text "Results" give <FRM_X
-                ' test="Results"></FRM_X>. A quote, '<' or '&' in the text makes invalid XML, and
-                ' then Nothing is returned.
-                doc.InnerXml = "<" + frm.Name + " test=""" + frm.Text + """></" + frm.Name + ">"
+                ' text="Results"></FRM_X>. The text is escaped when set as an attribute.
+                doc.InnerXml = "<" + frm.Name + "></" + frm.Name + ">"
                 formNode = doc.SelectSingleNode(frm.Name)
+                CType(formNode, XmlElement).SetAttribute("text", frm.Text)
                 For Each ctl As Control In frm.Controls
                     addXMLNode(formNode, ctl)
                 Next
