@@ -46,6 +46,11 @@ Public Class MODIFY_GraphSettings
 
     End Sub
     Private Sub BTNok_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTNok.Click
+        If Not (IsNumeric(CBX_XaxisT.Text) AndAlso IsNumeric(CBX_XgridMajT.Text) AndAlso IsNumeric(CBX_XgridMinT.Text) _
+                AndAlso IsNumeric(CBX_YaxisT.Text) AndAlso IsNumeric(CBX_YgridMajT.Text) AndAlso IsNumeric(CBX_YgridMinT.Text)) Then
+            MessageBox.Show("Pen width must be a number.")
+            Return
+        End If
         OkSelected = True
         ' Hide, not Close, ends ShowDialog without tearing down the controls, so GetGraphSettings
         ' can still read them. Closing with the title bar leaves OkSelected False, so nothing is
@@ -174,8 +179,8 @@ Public Class MODIFY_GraphSettings
         G.Xmin = F.TXT_Xmin.Text
         G.ReverseX = F.CHK_ReverseX.Checked
         G.CrossX_Y = F.TXT_XcrossesY.Text
-        ' The editable combo text is converted to Single implicitly. Non-numeric text throws here,
-        ' after the earlier fields have already been written.
+        ' The editable combo text is converted to Single implicitly. BTNok_Click only lets OK
+        ' through when every pen-width box holds a number.
         G.XaxisPen.Width = F.CBX_XaxisT.Text
         G.XaxisPen.Color = F.BTN_XaxisColor.BackColor
         G.ShowX = F.CHK_XaxisShow.Checked
