@@ -561,7 +561,7 @@ Module MOD_3DCalculator
         Public Sub OptimizeFrame(ByRef W As List(Of WaleSegment), ByRef S3 As List(Of Strut3DD), ByRef WLS As List(Of WaleSection), ByRef ST3() As Strut, ByRef P3 As Project3D_Deep)
 
             Dim n As Integer = 0
-            If Not P3.WallPerimeters Is Nothing Then n = P3.WallPerimeters(0).DS_Index
+            If Not P3.WallPerimeters Is Nothing AndAlso P3.WallPerimeters.Count > 0 Then n = P3.WallPerimeters(0).DS_Index
             ' Uses the first perimeter's design section, and regenerates steel connections once
             ' the sections have changed.
             OptimizeFrame(W, S3, WLS, ST3, P3.DesignSections(n), P3)
@@ -1041,7 +1041,7 @@ Module MOD_3DCalculator
 
                             Case StrutTypes.END1HORZ_END2VERT
                                 If scon.StartConnectionItemTag = s.Tag Then
-                                    YLTMP = s.ReturnDistanceFromStartLength(scon.OFFset1, scon.OffsetFromEnd, P3)
+                                    YLTMP = s.ReturnDistanceFromStartLength(scon.OFFset1, scon.OffsetStartFromEnd, P3)
                                     Ly.Add(YLTMP)
                                 End If
                         End Select
