@@ -36,7 +36,20 @@ Partial Module MOD_3D_Project
                 tempRP1.IsWale1 = True
                 tempRP1.StrutIndexPos = STRpos.Count
                 Dim booB As Boolean
-                booB = posL.Item(iPOS).InsertAtX(tempRP1, Dclear)
+                ' Waler 1 is tried only when waler 2 took the strut. If waler 1 refuses it, the
+                ' waler 2 entry is taken back, so no entry points at a strut that is not added.
+                If booA Then booB = posL.Item(iPOS).InsertAtX(tempRP1, Dclear)
+                If booA And Not booB Then
+                    Dim R2 As List(Of RelStrutPosition) = posL.Item(iPOSW2).R
+                    Dim k2 As Integer = R2.IndexOf(tempRP2)
+                    If k2 >= 0 Then
+                        R2.RemoveAt(k2)
+                    Else
+                        For Each rp As RelStrutPosition In R2
+                            If rp.x = tempRP2.x And rp.StrutIndexPos = tempRP2.StrutIndexPos And Not rp.IsWale1 Then rp.StrutIndexPos = -1
+                        Next
+                    End If
+                End If
 
                 ' STRpos is appended only when both waler inserts report success.
                 If Not (booA And booB) Then Return False
@@ -146,7 +159,7 @@ Partial Module MOD_3D_Project
                             'not it may the right one
                             'check if the angle of the strut to the waler 2 is ok
                             If WaleToStrutAngleOnWaler2IsAdequate(Ctemp, POS0, WL(Ctemp.WaleIndex2), NN, NV, WP, SearchDistance, WL, OptConsiderWalerEXT) Then
-                                If xLVAL(i) < LMIN Then
+                                If xLVAL(i) >= 0 Then
                                     'another check
                                     Dim iPOS As Integer = -1
                                     For j = 0 To PosL.Count - 1
@@ -236,7 +249,7 @@ Partial Module MOD_3D_Project
                     ' Distances are measured in plan, from the strut start to each hit point.
                     LtotT.Add(Node_DistancePlan(nC, nInt.Item(i)))
                 Next i
-                Dim LMIN As Double = LtotT.Item(0)
+                Dim LMIN As Double = Double.MaxValue
                 Dim iMIN As Integer = 0
                 valWLcrit = 0
 
@@ -431,7 +444,7 @@ Partial Module MOD_3D_Project
                 End If
 FinSection:
                 Ctemp = Lmax - SI
-                Vals.Add(Ctemp)
+                If nS <= 1 Or [ShorT] <= 0 Then Vals.Add(Ctemp)
                 If Vals.Count > 0 Then
                     If ValP.Count > 2 Then
                         ' Candidates closer than half a spacing to an existing interior marker are
