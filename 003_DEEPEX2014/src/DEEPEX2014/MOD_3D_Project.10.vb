@@ -543,7 +543,7 @@ NG7:
                 ' Borings are mapped here, wall sections for staging walls and wall elements,
                 ' soils for layer lines and wale sections for wale beams.
                 MyV.BoringIndex = MatConcreteTransformList(MyV.BoringIndex)
-                If MyV.LinkIndex >= 0 Then MyV.LinkIndex += I2
+                If MyV.LinkIndex >= 0 Then MyV.LinkIndex += I2 + 1
                 For J = 0 To MyV.GetNumberOfWalls
                     MyV.Staging(J).MyWall.MyWallIndex = WaleSectionTransformList(MyV.Staging(J).MyWall.MyWallIndex)
                 Next J
