@@ -391,8 +391,8 @@ Partial Module MOD_3D_Project
 
             'Order X left to right
             If middlePointsL.Count > 1 Then
-                For Q = 0 To elevationPointsNodes.Count - 2
-                    For R = Q + 1 To elevationPointsNodes.Count - 1
+                For Q = 0 To middlePointsL.Count - 2
+                    For R = Q + 1 To middlePointsL.Count - 1
                         If middlePointsL(R).X < middlePointsL(Q).X Then
                             SwapDpoints(middlePointsL(R), middlePointsL(Q)) 'replacement for Swap function
                         End If
@@ -501,7 +501,7 @@ Partial Module MOD_3D_Project
             End If
             If lelTopPoints.Count > 1 Then
 
-                If lelTopPoints(0).X <> N2.X Or lelTopPoints(0).Y <> N2.Y Then 'Add End Node
+                If lelTopPoints(lelTopPoints.Count - 1).X <> N2.X Or lelTopPoints(lelTopPoints.Count - 1).Y <> N2.Y Then 'Add End Node
                     'Insert END node
                     Dim pvl As New Dtm.sDtmVertexL
                     pvl.x = N2.X
