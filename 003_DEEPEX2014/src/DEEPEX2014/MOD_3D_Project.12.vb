@@ -16,7 +16,7 @@ Partial Module MOD_3D_Project
             MyNode.Y = DS.Staging(0).MyWall.Y
             Dim A As Double = DS.AngleFromY
             Dim TOPODISTANCE As Double = DS.Staging(iWall).S(0).SurfaceR(0).X - DS.Staging(iWall).MyWall.X
-            Dim LimitMinLeft As Double = DS.Staging(0).S(iWall).SurfaceR(0).X
+            Dim LimitMinLeft As Double = DS.Staging(iWall).S(0).SurfaceR(0).X
             Dim MyNodeFar As New NODE(False)
             ' This is measured from the surface start rather than from the wall. MyNodeFar is
             ' offset from the already shifted MyNode, so it lands at the right X limit. For
@@ -86,8 +86,8 @@ Partial Module MOD_3D_Project
             If MyNL.Count > 1 Then
                 ' Exchange sort by ascending X, so the surface array receives points left to
                 ' right.
-                For I = 0 To NList.Count - 2
-                    For J = I + 1 To NList.Count - 1
+                For I = 0 To MyNL.Count - 2
+                    For J = I + 1 To MyNL.Count - 1
                         If MyNL(J).X < MyNL(I).X Then SwapDpoints(MyNL(J), MyNL(I))
                     Next
                 Next
@@ -149,7 +149,7 @@ Partial Module MOD_3D_Project
             MyNode.Y = DS.Staging(0).MyWall.Y
             Dim A As Double = DS.AngleFromY
             Dim TOPODISTANCE As Double = DS.Staging(iWall).S(0).SurfaceR(0).X - DS.Staging(iWall).MyWall.X
-            Dim LimitMinLeft As Double = DS.Staging(0).S(iWall).SurfaceR(0).X
+            Dim LimitMinLeft As Double = DS.Staging(iWall).S(0).SurfaceR(0).X
             Dim MyNodeFar As New NODE(False)
             Dim TOPODISTANCEFAR As Double = DS.Staging(iWall).S(0).GetRightXLimit - DS.Staging(0).S(0).SurfaceR(0).X
 
@@ -592,7 +592,7 @@ Partial Module MOD_3D_Project
                 D.Add(Math.Sqrt((x - Borings(i1).X) ^ 2 + (y - Borings(i1).Y) ^ 2))
                 L.Add(i1)
             Next
-            distance = L(0)
+            If L.Count > 0 Then distance = L(0)
 
             For i1 = 0 To L.Count - 2
                 For i2 = i1 + 1 To L.Count - 1
