@@ -218,9 +218,9 @@ Partial Module MOD_3D_Project
                     Dim retnode As New Node3D
                     retnode.X = NODES_VAR(myindex).X
                     retnode.Y = NODES_VAR(myindex).Y
-                    ' Z is taken from stage 0 whatever MyN is passed.
+                    ' Z is taken from stage MyN, limited to the last stage of the node.
                     Dim mynstages As Integer = Math.Min(NODES_VAR(myindex).Z.GetUpperBound(0), MyN)
-                    retnode.Z = NODES_VAR(myindex).Z(0)
+                    retnode.Z = NODES_VAR(myindex).Z(mynstages)
                     ' Name holds the list index as text, not the node tag.
                     retnode.Name = CStr(myindex)
                     Return retnode
@@ -467,12 +467,12 @@ Partial Module MOD_3D_Project
                 End If
                 Dim myboring = Borings(Me.SoilStratigraphy3DFEM.BoringIndex)
                 If myboring.MyLayers(myboring.MyLayers.Count - 1).EL > Surfaces3D(0).Zuser(0) Then
-                    NEwSurfacePossible = True
                     If NEwSurfacePossible Then
                         NewgwSuggestion = Math.Max(NewgwSuggestion, myboring.MyLayers(myboring.MyLayers.Count - 1).EL)
                     Else
                         NewgwSuggestion = myboring.MyLayers(1).EL
                     End If
+                    NEwSurfacePossible = True
                 End If
                 If NEwSurfacePossible Then
                     'suggest new surface change
