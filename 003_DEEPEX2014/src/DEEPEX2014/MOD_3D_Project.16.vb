@@ -509,9 +509,8 @@ Partial Module MOD_3D_Project
             Next
         End Sub
         Public Sub DeleteAnchorsAboveWallSegmentTop(ByRef w As WallSegment, MinOffset As Double, ByRef L As List(Of Anchor3D))
-            ' The early exit looks at the project's Anchors3D, not at L. An empty L still runs the
-            ' lookups, and a filled L is left alone when Anchors3D is empty.
-            If Anchors3D.Count = 0 Then Exit Sub
+            ' The early exit looks at L, so an empty L skips the lookups.
+            If L.Count = 0 Then Exit Sub
             Dim DXx As WallSegmentDx = w.GetSegmentDx(Me)
             Dim useSingleSection As Boolean = False
             If DXx IsNot Nothing Then useSingleSection = DXx.useSingleSection
