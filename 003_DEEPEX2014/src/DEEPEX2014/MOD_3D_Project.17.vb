@@ -122,9 +122,8 @@ Partial Public Class Project3D_Deep
             MyPer.Name = "Excavation Perimeter " & Me.Perimeters3D.Count + 1
             iPER = L.Count
             L.Add(New Perimeter3D(False))
-            Dim StrIPER As String = L(iPER).Name
+            ' The clone carries the name set above.
             L(iPER) = MyPer.Clone()
-            L(iPER).Name = StrIPER
         Else
             ' The slot keeps its existing name and only its geometry is replaced.
             Dim StrIPER As String = L(iPER).Name
@@ -175,7 +174,7 @@ Partial Public Class Project3D_Deep
                     End If
                 End If
             Catch ex As Exception
-
+                MsgBox(ex.Message, MsgBoxStyle.Exclamation, MyProgName & ": Import from DXF")
             End Try
         End If
 
