@@ -77,7 +77,10 @@ Partial Module MOD_3D_Project
 
                 Else
                     If A3.UseWale1 Then
-                        Return P3.WaleSegments(A3.WS_Index1).GetWallPerimeterIndex(A3.WS_Index1, P3.WallPerimeters)
+                        ' The first argument is an output (the wale's segment index), so a
+                        ' local takes it and the anchor's WS_Index1 stays as it is.
+                        Dim iSegW As Integer
+                        Return P3.WaleSegments(A3.WS_Index1).GetWallPerimeterIndex(iSegW, P3.WallPerimeters)
                     End If
                 End If
                 Return -1
@@ -398,7 +401,7 @@ Partial Module MOD_3D_Project
             Public Shared Sub GenerateConfigurationAtElevation(ByRef ELEV As Double, ByRef IsActive() As Boolean, ByRef nST As Integer, ByRef iWP As Integer, ByRef WP As List(Of WallPerimeter), ByRef WL As List(Of WaleSegment), ByRef SHOR As Double, ByRef S3 As List(Of Strut3DD), ByRef STRUT_SEC_INDEX As Integer, UseHydraulicStrutsB As Boolean, ByRef P3 As Project3D_Deep, Optional ConsiderActiveStatus As Boolean = False)
                 'get a list of walers corresponding to the elevation provided
 
-                Dim iWL As List(Of Integer) = StrutSmartGeneration.GenerateWalerListAtWallPerimeterAndElevation(ELEV, -1, nST, iWP, WP, WL, False)
+                Dim iWL As List(Of Integer) = StrutSmartGeneration.GenerateWalerListAtWallPerimeterAndElevation(ELEV, nST, nST, iWP, WP, WL, ConsiderActiveStatus)
                 If iWL Is Nothing Then Exit Sub
                 If iWL.Count = 0 Then Exit Sub
 
