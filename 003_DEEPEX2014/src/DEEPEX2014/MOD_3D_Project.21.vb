@@ -667,6 +667,7 @@ Partial Module MOD_3D_Project
             If valStationOptPositions Is Nothing Then DC.valStationOptPositions = Nothing Else DC.valStationOptPositions.AddRange(valStationOptPositions)
             If valSupportElementGroupItems Is Nothing Then DC.valSupportElementGroupItems = Nothing Else DC.valSupportElementGroupItems = New List(Of PairItemSelection) : DC.valSupportElementGroupItems.AddRange(valSupportElementGroupItems)
             If valTunnelBolts Is Nothing Then DC.valTunnelBolts = Nothing Else DC.valTunnelBolts.AddRange(valTunnelBolts)
+            If valUniformAreaSucharges Is Nothing Then DC.valUniformAreaSucharges = Nothing Else DC.valUniformAreaSucharges.AddRange(valUniformAreaSucharges)
             If valPerimeters3D Is Nothing Then DC.valPerimeters3D = Nothing Else DC.valPerimeters3D.AddRange(valPerimeters3D)
 
             Return DC
