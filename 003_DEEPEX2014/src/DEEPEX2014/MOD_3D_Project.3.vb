@@ -59,7 +59,7 @@ Partial Module MOD_3D_Project
 
                     For c1 = 0 To iWallPerOriginal.GetUpperBound(0)
                         If WL.WP_Index = iWallPerOriginal(c1) Then
-                            WL.WP_Index = iWallPerOriginal(c1)
+                            WL.WP_Index = c1
                             r = False
                             Return r
                         End If
@@ -188,8 +188,8 @@ loopend:
 
             Try    ' N1
 
-                ' Type 4 is not resolved here, so its WL1_Index keeps its previous value.
-                If s.GENERALTYPE < 3 Then
+                ' Types 0, 1, 2 and 4 can connect N1 to a wale.
+                If s.GENERALTYPE < 3 Or s.GENERALTYPE = 4 Then
                     If s.UseWaleN1 Then
                         k = WaleSegment.ReturnIndexFromTag(WaleSegments, s.WL1_TAG)
                         s.WL1_Index = k
@@ -625,9 +625,9 @@ loopend:
 
 gettoend:
                 Next
-                If k >= 0 Then
-                    PER.PTS.RemoveAt(anint(k))
-                End If
+                For c2 = k To 0 Step -1
+                    PER.PTS.RemoveAt(anint(c2))
+                Next
                 ' The result is False whenever the loop completes, even when points were
                 ' unresolved. True comes only from an exception outside the per-point handlers,
                 ' such as PTS being Nothing.
@@ -671,7 +671,7 @@ gettoend:
 
                     For i = 0 To iPerOriginal.GetUpperBound(0)
                         If A3D.PER_Index = iPerOriginal(i) Then
-                            A3D.PER_Index = iPerOriginal(i)
+                            A3D.PER_Index = i
                             r = False
                             Return r
                         End If
@@ -690,7 +690,7 @@ gettoend:
 
                     For i = 0 To iSurOriginal.GetUpperBound(0)
                         If A3D.SUR_Index = iSurOriginal(i) Then
-                            A3D.SUR_Index = iSurOriginal(i)
+                            A3D.SUR_Index = i
                             r = False
                             Return r
                         End If
