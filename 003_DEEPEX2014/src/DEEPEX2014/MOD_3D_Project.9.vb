@@ -398,7 +398,7 @@ ExitTheSub:
                     Dim MyLowLevel As Double = Return_3D_LowestLevel(MyN, WaleSegments, MyCurrentLevel, Me)
                     Dim ViewLevel As Double = ViewingHeight
 
-                    If CInt(OptConsiderExtends) > 0 Then
+                    If OptConsiderExtends Then
 
                         Dim ts1 As MOD_Anchors3D.Anchor3D
                         upd = Anchors3DVisible.Count - 1
@@ -407,6 +407,9 @@ ExitTheSub:
 
                         For vx = 0 To Anchors3DVisible.Count - 1
                             jx = Anchors3DVisible(vx)
+                            ' An index past the end, left by a deletion before the list was
+                            ' rebuilt, is skipped.
+                            If jx >= Anchors3D.Count Then Continue For
                             ts1 = Anchors3D(jx)
                             If ts1.DetectPath Is Nothing Then STR(jx).DetectPath = New DetectionPath(0, 0, 0, 0)
                             RedrawArr(vx) = ts1.DetectPath.IsSelected
@@ -424,6 +427,11 @@ ExitTheSub:
 
                     For jx = 0 To upd
                         Try
+                            ' Every anchor's selection is reset before the stage and level
+                            ' filters, so anchors filtered out end up unselected.
+                            If STR(jx).DetectPath Is Nothing Then STR(jx).DetectPath = New DetectionPath(0, 0, 0, 0)
+                            RedrawArr(jx) = STR(jx).DetectPath.IsSelected
+                            STR(jx).DetectPath.IsSelected = False
                             ' The stage index is clamped to the last IsActive entry, so stages
                             ' beyond the array reuse the last state.
                             Dim lvl1 As Integer = Min(MyN, STR(jx).IsActive.GetUpperBound(0))
@@ -444,12 +452,7 @@ ExitTheSub:
                                 If Not VAL_IsWithinTolerance(LVL, MyLowLevel, ViewLevel) Then GoTo NextDetection
                             End If
 
-                            ' Only anchors that pass the stage and level filters get their
-                            ' selection reset and tested. Anchors filtered out keep their previous
-                            ' IsSelected.
-                            If STR(jx).DetectPath Is Nothing Then STR(jx).DetectPath = New DetectionPath(0, 0, 0, 0)
-                            RedrawArr(jx) = STR(jx).DetectPath.IsSelected
-                            STR(jx).DetectPath.IsSelected = False
+                            ' Only anchors that pass the stage and level filters are tested.
 
                             If STR(jx).DetectPath.IsDetected(MyX, MyY) = True Then
                                 MyReturnList.Add(jx)
@@ -519,7 +522,7 @@ ExitTheSub:
                 Dim MyLowLevel As Double = Return_3D_LowestLevel(MyN, WaleSegments, MyCurrentLevel, Me)
                 Dim ViewLevel As Double = ViewingHeight
 
-                If CInt(OptConsiderExtends) > 0 Then
+                If OptConsiderExtends Then
 
                     Dim ts1 As MOD_Struts3D.Strut3DD
                     upd = Struts3Dvisible.Count - 1
@@ -528,6 +531,9 @@ ExitTheSub:
 
                     For vx = 0 To Struts3Dvisible.Count - 1
                         jx = Struts3Dvisible(vx)
+                        ' An index past the end, left by a deletion before the list was rebuilt, is
+                        ' skipped.
+                        If jx >= Struts3D.Count Then Continue For
                         ts1 = Struts3D(jx)
                         If ts1.DetectPath Is Nothing Then STR(jx).DetectPath = New DetectionPath(0, 0, 0, 0)
                         RedrawArr(vx) = ts1.DetectPath.IsSelected
