@@ -218,7 +218,7 @@ Partial Module MOD_3D_ProjectDraw
 
 
                                             CONCSECCOMP.DrawPositionedRebarsRotated(g, CONCSECCOMP.MyRB, False, x1, y1, SCLP, SCL, DEG, Color.Black, P3.GeneralInfo)
-                                            CONCSECCOMP.DrawPositionedSteelBeamsRotated(g, MyW.Diaphragm(0), MyW.Diaphragm(0).SteelBMS, False, x1, y1, SCLP, SCL, THETA, P3.GeneralInfo)
+                                            CONCSECCOMP.DrawPositionedSteelBeamsRotated(g, MyW.Diaphragm(0), MyW.Diaphragm(0).SteelBMS, False, x1, y1, SCLP, SCL, Mod_Math.RAD(THETA), P3.GeneralInfo)
 
                                         End If
                                     End If
@@ -291,7 +291,7 @@ Partial Module MOD_3D_ProjectDraw
 
 
                                         CONCSECCOMP.DrawPositionedRebarsRotated(g, CONCSECCOMP.MyRB, False, x1, y1, SCLP, SCL, DEG, Color.Black, P3.GeneralInfo)
-                                        CONCSECCOMP.DrawPositionedSteelBeamsRotated(g, MyW.Diaphragm(0), MyW.Diaphragm(0).SteelBMS, False, x1, y1, SCLP, SCL, THETA, P3.GeneralInfo)
+                                        CONCSECCOMP.DrawPositionedSteelBeamsRotated(g, MyW.Diaphragm(0), MyW.Diaphragm(0).SteelBMS, False, x1, y1, SCLP, SCL, Mod_Math.RAD(THETA), P3.GeneralInfo)
                                     End If
                                 End If
 
@@ -538,10 +538,16 @@ Partial Module MOD_3D_ProjectDraw
                         MyPath.AddLine(XTIRO(i - 1), YTIRO(i - 1), XTIRO(i), YTIRO(i))
                     Next
 
+                    MyPath.CloseFigure()
                     g.FillPath(BrushYellow, MyPath)
                     g.DrawPath(pennera, MyPath)
 
             End Select
+
+            pennera.Dispose()
+            BrushLightGrey.Dispose()
+            BrushYellow.Dispose()
+            MyPath.Dispose()
 
         End Sub
 
