@@ -7,7 +7,7 @@ Partial Module MOD_3D_ProjectDraw
 
         Public Shared Sub DrawSoilZone3Dplan(ByRef o As MOD_SoilZone.SoilZone3D, ByRef MyN As Int32, ByRef g As Drawing.Graphics, ByRef MyG As MODgraphs.GraphSetting, ByRef Xo As Int32, ByRef Yo As Int32, ByRef P3 As MOD_3D_Project.Project3D_Deep)
             Dim MyP As New Pen(Color.LightGray)
-            Dim MyGP As New GraphicsPath
+            Dim MyGP As GraphicsPath
             MyGP = o.GenerateGraphicsPath(MyG, Xo, Yo, MyG.ScaleX, 0)
             If o.GetActiveState(MyN) Then
                 MyP.Color = Color.Violet
@@ -18,12 +18,15 @@ Partial Module MOD_3D_ProjectDraw
                 If ix >= 0 Then
                     Dim b As Brush = New Drawing.Drawing2D.HatchBrush(Drawing.Drawing2D.HatchStyle.Percent25, P3.Soils(ix).Color, Color.Transparent)
                     g.FillPath(b, MyGP)
+                    b.Dispose()
                 End If
             Else
                 ' Inactive zones keep the light gray pen and get no fill.
                 MyP.DashStyle = Drawing.Drawing2D.DashStyle.DashDotDot
             End If
             g.DrawPath(MyP, MyGP)
+            MyGP.Dispose()
+            MyP.Dispose()
         End Sub
 
         Public Shared Sub DrawPerimeterLined3Dplan(ByRef p As MOD_Tunnels.PerimeterLine3D, ByRef MyPEN As System.Drawing.Pen, ByRef MyB As Drawing.SolidBrush, ByRef g As Drawing.Graphics, ByRef MyG As MODgraphs.GraphSetting, ByRef Xo As Int32, ByRef Yo As Int32)
@@ -43,6 +46,7 @@ Partial Module MOD_3D_ProjectDraw
             MyGP.CloseAllFigures()
             If Not MyB Is Nothing Then g.FillPath(MyB, MyGP)
             If Not MyPEN Is Nothing Then g.DrawPath(MyPEN, MyGP)
+            MyGP.Dispose()
         End Sub
 
         Public Shared Sub DrawHDDresultsPlan(ByRef P3 As MOD_3D_Project.Project3D_Deep, ByVal MyN As Int32, ByRef g As Drawing.Graphics, ByRef MyG As MODgraphs.GraphSetting, ByVal MyXo As Int32, ByVal MyYo As Int32)
@@ -72,6 +76,15 @@ Partial Module MOD_3D_ProjectDraw
             ' replaced, so a negative maximum flips the sign again.
             Dim pullScale As Double = -100 / mxPull
             Dim settScale As Double = -100 / mxSett
+            ' ReturnMaxVal has no case for Pallow (code 7), so its maximum is taken from the points.
+            Dim mxPallow As Double = 0
+            For Each t In MyResultSet
+                For Each pnt In t.PT
+                    mxPallow = Math.Max(mxPallow, pnt.pALLOW)
+                Next
+            Next
+            If mxPallow = 0 Then mxPallow = 1
+            Dim pallowScale As Double = -100 / mxPallow
             For Each H In MyResultSet
                 For Each rt In IX
                     Dim s As String = P3.GeneralInfo.UnitS
@@ -90,7 +103,7 @@ Partial Module MOD_3D_ProjectDraw
                 End If
                 If MOD_DrawDeepEX2D.HYDfractureResultViewOptions.ViewPallow = True Then
                     LC = 58
-                    MOD_DrawDeepEX2D.DrawDeepEX2D.Draw_Along_PointsSingle(H, g, MyG, settScale, MyXo, MyYo, MOD_DrawDeepEX2D.DrawResultsSettings(LC).MyFillBrush, MOD_DrawDeepEX2D.DrawResultsSettings(LC).MyPen, 0, 7, rf, P3.GeneralInfo.UnitD, False, 100)
+                    MOD_DrawDeepEX2D.DrawDeepEX2D.Draw_Along_PointsSingle(H, g, MyG, pallowScale, MyXo, MyYo, MOD_DrawDeepEX2D.DrawResultsSettings(LC).MyFillBrush, MOD_DrawDeepEX2D.DrawResultsSettings(LC).MyPen, 0, 7, rf, P3.GeneralInfo.UnitD, False, 100)
                 End If
                 If MOD_DrawDeepEX2D.HYDfractureResultViewOptions.ViewStressCheckType > 0 Then
                     Select Case MOD_DrawDeepEX2D.HYDfractureResultViewOptions.ViewStressCheckType
@@ -126,6 +139,7 @@ Partial Module MOD_3D_ProjectDraw
                     End If
                 Next
             Next
+            PlanPen.Dispose()
         End Sub
 
     End Class
