@@ -122,22 +122,20 @@ Partial Module MOD_3D_ProjectDraw
                 ' drawing only happens when the list is not empty.
                 If P3.SubwayLines.Count > 0 Then
 
-                    MySubwayPen = New Pen(Color.Blue, 3)
-                    MySubwayPen.DashStyle = Drawing2D.DashStyle.Solid
-
                     If OptConsiderZoomExtends Then
 
                         For Each indexLine In P3.SubwayLinesVisible
-                            ' Each subway line is drawn 3 wide in its own color. The blue pen
-                            ' created above is replaced before any line is drawn.
+                            ' Each subway line is drawn 3 wide in its own color.
                             MySubwayPen = New Pen(P3.SubwayLines(indexLine).MyColor, 3)
                             P3.SubwayLines(indexLine).Draw(g, MyG, MySubwayPen, -1, MyXo, MyYo)
+                            MySubwayPen.Dispose()
                         Next
 
                     Else 'all
                         For i = 0 To P3.SubwayLines.Count - 1
                             MySubwayPen = New Pen(P3.SubwayLines(i).MyColor, 3)
                             P3.SubwayLines(i).Draw(g, MyG, MySubwayPen, -1, MyXo, MyYo)
+                            MySubwayPen.Dispose()
                         Next i
 
                     End If
@@ -177,6 +175,7 @@ Partial Module MOD_3D_ProjectDraw
                             MyUtilityPen = New Pen(P3.UtilityLines(indexLine).MyColor, MyUtilityThickness)
                             MyUtilityPen.DashStyle = Drawing2D.DashStyle.Solid
                             P3.UtilityLines(indexLine).Draw(g, MyG, MyUtilityPen, -1, MyXo, MyYo)
+                            MyUtilityPen.Dispose()
                         Next
                     Else 'all
                         For i = 0 To P3.UtilityLines.Count - 1
@@ -191,6 +190,7 @@ Partial Module MOD_3D_ProjectDraw
                             MyUtilityPen = New Pen(P3.UtilityLines(i).MyColor, MyUtilityThickness)
                             MyUtilityPen.DashStyle = Drawing2D.DashStyle.Solid
                             P3.UtilityLines(i).Draw(g, MyG, MyUtilityPen, -1, MyXo, MyYo)
+                            MyUtilityPen.Dispose()
                         Next i
                     End If
 
@@ -210,7 +210,9 @@ Partial Module MOD_3D_ProjectDraw
 
                     If P3.SubwayOptimizer.SearchZone.Perimeter.PT.Count > 0 Then
                         ' The search zone is drawn only when its perimeter has points.
-                        DrawProjectRegion(g, MyXo, MyYo, Nothing, P3.SubwayOptimizer.SearchZone, MyG, New Pen(Color.Orange, 2))
+                        Using zonePen As New Pen(Color.Orange, 2)
+                            DrawProjectRegion(g, MyXo, MyYo, Nothing, P3.SubwayOptimizer.SearchZone, MyG, zonePen)
+                        End Using
                     End If
 
                     If P3.SubwayOptimizer.StationOptions.Count > 0 Then
@@ -599,6 +601,7 @@ Partial Module MOD_3D_ProjectDraw
                 Catch ex As Exception
 
                 End Try
+                mygpen.Dispose()
 
             Next
 
@@ -628,6 +631,11 @@ Partial Module MOD_3D_ProjectDraw
             Catch ex As Exception
 
             End Try
+
+            MyNodePen.Dispose()
+            Small_FONT.Dispose()
+            MyFont.Dispose()
+            MyFont11.Dispose()
 
         End Sub
 
