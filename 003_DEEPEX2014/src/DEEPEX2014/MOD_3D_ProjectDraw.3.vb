@@ -96,19 +96,19 @@ Partial Module MOD_3D_ProjectDraw
 
 
                     ' The view extents are anchored on the project reference point. With SCLP =
-                    ' 0.5 and the reference point at local pixel (200, 100), Xmin = RefX - 100 and
-                    ' Ymax = RefY + 50. Y is negated because screen Y grows downward while map Y
+                    ' 0.5 and the reference point at local pixel (200, 100), Xmin = RefX - 400 and
+                    ' Ymax = RefY + 200. Y is negated because screen Y grows downward while map Y
                     ' grows upward.
-                    deltaX = (D1.X * SCLP)
+                    deltaX = (D1.X / SCLP)
                     MyG.Xmin = P3.MapRef.RefX - deltaX
-                    deltaY = (-D1.Y * SCLP)
+                    deltaY = (-D1.Y / SCLP)
                     MyG.Ymax = P3.MapRef.RefY - deltaY
 
                     '
-                    MyG.Xmax = MyG.Xmin + GMP.Width * SCLP
-                    ' The extents span the full control size, so Ymin lies Height * SCLP below
+                    MyG.Xmax = MyG.Xmin + GMP.Width / SCLP
+                    ' The extents span the full control size, so Ymin lies Height / SCLP below
                     ' Ymax.
-                    MyG.Ymin = MyG.Ymax - GMP.Height * SCLP
+                    MyG.Ymin = MyG.Ymax - GMP.Height / SCLP
                     ' 
                     '   get today layer graphic graph center , when we may need to update re center picx
                     '
@@ -280,10 +280,14 @@ Partial Module MOD_3D_ProjectDraw
                     End If
                     '
                     If BuildingDamageCostAnalysisSettings.ShowAverageCosts = True Then
-                        ' With regenerated extents the averages are taken over the list collected
-                        ' above, which is empty when zoom extents are off. Otherwise they are
+                        ' With regenerated extents and zoom extents on, the averages are taken over
+                        ' the current visible structures. Otherwise they are
                         ' taken over every structure in the project.
-                        If optregenextends = True Then
+                        If optregenextends = True And OptConsiderZoomExtends = True Then
+                            Extrlist = New List(Of ExtrudedStructure)
+                            For Each iEXT As Integer In P3.ExtrudedStructuresVisible
+                                Extrlist.Add(P3.ExtrudedStructures(iEXT))
+                            Next
                             MOD_ExtrudedStructure.ExtrudedStructure.DrawCostAtStageAllBuildings(g, Extrlist,
                                                      P3, MyG, iSTAGE, Brushes.Yellow, MyFontMedium, MyXo, MyYo, MyAltStr)
                         Else
@@ -354,6 +358,7 @@ Partial Module MOD_3D_ProjectDraw
                                     g.DrawPath(penHighway, roadPath)
                             End Select
                         End If
+                        roadPath.Dispose()
                     Next
 
                     'SIZE OF THE INTERSECTION MARKERS ACCORDING TO THE SCALE
@@ -379,11 +384,21 @@ Partial Module MOD_3D_ProjectDraw
                             square(3).X = CSng(center.X + halfSize)
                             square(3).Y = CSng(center.Y - halfSize)
                             crossPath.AddLines(square)
+                            crossPath.CloseFigure()
                             g.DrawPath(penIntersection, crossPath)
+                            crossPath.Dispose()
                         Next
                     End If
 
                 End If
+
+                penIntersection.Dispose()
+                penMajor.Dispose()
+                penMinor.Dispose()
+                penHighway.Dispose()
+                brushGreen.Dispose()
+                brushOrange.Dispose()
+                brushRed.Dispose()
 
             End Sub
 
