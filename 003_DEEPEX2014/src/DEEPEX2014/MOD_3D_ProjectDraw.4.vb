@@ -312,7 +312,7 @@ Partial Module MOD_3D_ProjectDraw
                     If S3 IsNot Nothing Then
                         For i = 0 To S3.Count - 1
                             Dim tN = Math.Min(MyN, S3(i).IsActive.GetUpperBound(0))
-                            If S3(i).IsActive(MyN) = True Then
+                            If S3(i).IsActive(tN) = True Then
                                 S3(i).DrawPlan_Reactions(MyN, g, MyG, P3.NODES, WLS, scalefactor, MyXo, MyYo, P3.WallPerimeters, P3)
                             End If
                         Next
@@ -386,7 +386,7 @@ Partial Module MOD_3D_ProjectDraw
                     If S3 IsNot Nothing Then
                         For i = 0 To S3.Count - 1
                             Dim tN = Math.Min(MyN, S3(i).IsActive.GetUpperBound(0))
-                            If S3(i).IsActive(MyN) = True Then
+                            If S3(i).IsActive(tN) = True Then
                                 S3(i).Draw_Reaction(g, P3.DesignSections, P3.NODES, 0, WLS, MyN, MyXo, MyYo, MyG, MyI, scalefactor, WP, P3)
                             End If
                         Next
