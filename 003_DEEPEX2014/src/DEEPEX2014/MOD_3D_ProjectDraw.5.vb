@@ -562,6 +562,8 @@ Partial Module MOD_3D_ProjectDraw
             End If
             g.FillEllipse(StrutBrush, Rx, Rh, ws, ws)
             g.DrawEllipse(PenSup, Rx, Rh, ws, ws)
+            PenSup.Dispose()
+            StrutBrush.Dispose()
 
         End Sub
 
@@ -674,6 +676,7 @@ Partial Module MOD_3D_ProjectDraw
             SuppY = Rh - hs
             PathSprings.AddLine(XcoordOfSupp, YcoordOfSupELSE, XcoordOfSupp, SuppY)
             g.DrawPath(PenSup, PathSprings)
+            PathSprings.Dispose()
 
             Rx = CInt(Rx - ws / 2)
             'Top of the rectangle
@@ -705,7 +708,10 @@ Partial Module MOD_3D_ProjectDraw
                 CV_Y = SuppY - 10
                 StrutBrush.Color = Color.Black
                 g.DrawString(MyText, Fonts, StrutBrush, MysingleText, CV_Y)
+                Fonts.Dispose()
             End If
+            PenSup.Dispose()
+            StrutBrush.Dispose()
 
         End Sub
 
