@@ -154,7 +154,7 @@ NextI:
         Public Shared Sub DrawPlan_WalerGenWiz(ByRef g As Graphics, ByRef P3 As Project3D_Deep, ByRef MyG As GraphSetting, ByRef Xo As Integer, ByRef Yo As Integer)
 
 
-            Dim pLineA As New Pen(System.Drawing.Color.Blue)
+            Using pLineA As New Pen(System.Drawing.Color.Blue)
             Dim x1 As Integer, x2 As Integer, y1 As Integer, y2 As Integer
             For Each hL In P3.tempLines
                 ' Plan to screen mapping for x. With Xo = 10, Xmin = 0, ScaleX = 2 and X = 5, the
@@ -171,6 +171,7 @@ NextI:
                 g.DrawString(P3.WaleSegments(hL.Waler1).Name + ": " & Math.Round(hL.Offset1, 3), MyFontLarge, System.Drawing.Brushes.Red, x1, y1 + 10)
                 g.DrawString(P3.WaleSegments(hL.Waler2).Name + ": " & Math.Round(hL.Offset2, 3), MyFontLarge, System.Drawing.Brushes.Red, x2, y2 + 10)
             Next
+            End Using
             'add
             For Each PX In P3.waleGenPOS
                 If Not PX.POS Is Nothing Then
