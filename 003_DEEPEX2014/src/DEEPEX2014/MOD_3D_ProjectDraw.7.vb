@@ -157,11 +157,10 @@ Namespace DEEPEX2014
                                         WPi_id = WS(MySP(j).WS_Index1).WP_Index
                                         DSi_id = WP(WPi_id).DS_Index
                                         SPi_id = WS(MySP(j).WS_Index1).SP_Index
-                                        ' And does not short-circuit, so a negative SPi_id still
-                                        ' indexes Supports and throws. The per-anchor catch then
-                                        ' skips the anchor. Type 0 supports repeat at spacing s;
+                                        ' AndAlso short-circuits, so a negative SPi_id skips the
+                                        ' Supports lookup. Type 0 supports repeat at spacing s;
                                         ' every other type draws only index 0.
-                                        If SPi_id >= 0 And DS(DSi_id).Supports(SPi_id).Type = 0 Then
+                                        If SPi_id >= 0 AndAlso DS(DSi_id).Supports(SPi_id).Type = 0 Then
                                             s = DS(DSi_id).Supports(SPi_id).S
                                             Key3 = 0
                                             ' CInt rounds half to even, and a zero spacing makes
@@ -185,7 +184,7 @@ Namespace DEEPEX2014
                                                 IENDS = Math.Min(IENDS, M)
                                             End If
                                         Else
-                                            s = DS(DSi_id).Supports(SPi_id).S
+                                            If SPi_id >= 0 Then s = DS(DSi_id).Supports(SPi_id).S
                                             Key3 = 0
                                             IENDS = 0
                                         End If
@@ -228,7 +227,7 @@ Namespace DEEPEX2014
                                                 WPi_id = WS(WSx1).WP_Index
                                                 DSi_id = WP(WPi_id).DS_Index
                                                 SPi_id = WS(WSx1).SP_Index
-                                                If SPi_id >= 0 And DS(DSi_id).Supports(SPi_id).Type = 0 Then
+                                                If SPi_id >= 0 AndAlso DS(DSi_id).Supports(SPi_id).Type = 0 Then
                                                     s = DS(DSi_id).Supports(SPi_id).S
                                                     Key3 = 0
                                                     IENDS = CInt(L1 / s)
@@ -236,14 +235,14 @@ Namespace DEEPEX2014
                                                     If MySP(j).UseNode2() And MySP(j).UseWale2() Then
                                                         Key1 = WS(MySP(j).WS_Index2).N1()
                                                         Key2 = WS(MySP(j).WS_Index2).N2()
-                                                        If Not WP(WPi_id).SEGS(SEGx).IsVar1() Then
+                                                        If Not WS(MySP(j).WS_Index2).IsVar1() Then
                                                             nSEG2 = NN(Key1)
                                                         Else
                                                             nSEG2.X = NV(Key1).X
                                                             nSEG2.Y = NV(Key1).Y
                                                             nSEG2.Z = WS(MySP(j).WS_Index2).Z
                                                         End If
-                                                        If Not WP(WPi_id).SEGS(SEGx).IsVar2() Then
+                                                        If Not WS(MySP(j).WS_Index2).IsVar2() Then
                                                             nSEG2v = NN(Key2)
                                                         Else
                                                             nSEG2v.X = NV(Key2).X
@@ -255,7 +254,7 @@ Namespace DEEPEX2014
                                                         IENDS = Math.Min(IENDS, M)
                                                     End If
                                                 Else
-                                                    s = DS(DSi_id).Supports(SPi_id).S
+                                                    If SPi_id >= 0 Then s = DS(DSi_id).Supports(SPi_id).S
                                                     Key3 = 0
                                                     IENDS = 0
                                                 End If
@@ -337,6 +336,7 @@ Namespace DEEPEX2014
                     g.DrawLine(pen1, p2, p1)
                     x2 = x2 + dX2 : Y2 = Y2 + dY2  'SECOND POINT Mid between 2 Braces!
                 Next Nx0
+                pen1.Dispose()
                 Exit Sub
 Not_INIT:
                 Exit Sub
@@ -399,9 +399,9 @@ Not_INIT:
                     Dim SCL2 As Double
                     SCL2 = SCL * BraceWebThickness
                     '------------------------------------------------------------------------------------------------------------------------
-                    Call Pass_Strut_To_Beam(P3.Struts(i), BM)
-                    ColRot = P3.Struts(i).BM.Rotation
-                    If P3.Struts(i).IsDoubleMember = False Then 'NOromal CASE IS A SINGLE MEMBER  ' BEAM2   BRACE/RAKER
+                    Call Pass_Strut_To_Beam(MyStrut, BM)
+                    ColRot = MyStrut.BM.Rotation
+                    If MyStrut.IsDoubleMember = False Then 'NOromal CASE IS A SINGLE MEMBER  ' BEAM2   BRACE/RAKER
                         ' Plan end point is the horizontal projection Lfree·cos(Angle) along the
                         ' plan direction THETArad. Example: Lfree = 10, Angle = 60 degrees,
                         ' THETArad = 0 gives Xcoord + 5.
@@ -411,15 +411,15 @@ Not_INIT:
                         ' The two members are offset by Hspace/2 on either side, perpendicular to
                         ' the plan direction. Example: Hspace = 1 and THETArad = 0 put member 1 at
                         ' Y − 0.5 and member 2 at Y + 0.5.
-                        NN1.X = Xcoord + (P3.Struts(i).Hspace / 2.0) * (Math.Sin(THETArad)) : NN1.Y = Ycoord - (P3.Struts(i).Hspace / 2.0) * (Math.Cos(THETArad))
-                        NN2.X = Xcoord + MySP.Lfree * Math.Cos(THETArad) * Math.Cos(MySP.Angle * Math.PI / 180) + (P3.Struts(i).Hspace / 2.0) * (Math.Sin(THETArad)) : NN2.Y = Ycoord + MySP.Lfree * Math.Sin(THETArad) * Math.Cos(MySP.Angle * Math.PI / 180) - (P3.Struts(i).Hspace / 2.0) * (Math.Cos(THETArad))
+                        NN1.X = Xcoord + (MyStrut.Hspace / 2.0) * (Math.Sin(THETArad)) : NN1.Y = Ycoord - (MyStrut.Hspace / 2.0) * (Math.Cos(THETArad))
+                        NN2.X = Xcoord + MySP.Lfree * Math.Cos(THETArad) * Math.Cos(MySP.Angle * Math.PI / 180) + (MyStrut.Hspace / 2.0) * (Math.Sin(THETArad)) : NN2.Y = Ycoord + MySP.Lfree * Math.Sin(THETArad) * Math.Cos(MySP.Angle * Math.PI / 180) - (MyStrut.Hspace / 2.0) * (Math.Cos(THETArad))
                         Call DrawPlan_Beam(g, BM, Xo, Yo, MyG, SCL, SCL2, NN1, NN2, ColRot, 0, False, 0, 0, Nothing, Brushes.Crimson, True) ' BEAM2   BRACE/RAKER MEMBER 1
-                        NN3.X = Xcoord - (P3.Struts(i).Hspace / 2.0) * (Math.Sin(THETArad)) : NN3.Y = Ycoord + (P3.Struts(i).Hspace / 2.0) * (Math.Cos(THETArad))
-                        NN4.X = Xcoord + MySP.Lfree * Math.Cos(THETArad) * Math.Cos(MySP.Angle * Math.PI / 180) - (P3.Struts(i).Hspace / 2.0) * (Math.Sin(THETArad)) : NN4.Y = Ycoord + MySP.Lfree * Math.Sin(THETArad) * Math.Cos(MySP.Angle * Math.PI / 180) + (P3.Struts(i).Hspace / 2.0) * (Math.Cos(THETArad))
+                        NN3.X = Xcoord - (MyStrut.Hspace / 2.0) * (Math.Sin(THETArad)) : NN3.Y = Ycoord + (MyStrut.Hspace / 2.0) * (Math.Cos(THETArad))
+                        NN4.X = Xcoord + MySP.Lfree * Math.Cos(THETArad) * Math.Cos(MySP.Angle * Math.PI / 180) - (MyStrut.Hspace / 2.0) * (Math.Sin(THETArad)) : NN4.Y = Ycoord + MySP.Lfree * Math.Sin(THETArad) * Math.Cos(MySP.Angle * Math.PI / 180) + (MyStrut.Hspace / 2.0) * (Math.Cos(THETArad))
                         Call DrawPlan_Beam(g, BM, Xo, Yo, MyG, SCL, SCL2, NN3, NN4, ColRot, 0, False, 0, 0, Nothing, Brushes.Crimson, True) 'MEMBER 2
                         'CONNECT MEMBER 1 to MEMBER 2 with Flange Braces
                         'THETArad need not be equal to 0 and 180 in plan for the braces to exist
-                        Call DrawPlan_StrutFlangeBracesDoubleStrut(g, P3.Struts(i), Xo, Yo, MyG, SCL, SCL2, NN1, NN2, NN3, NN4)
+                        Call DrawPlan_StrutFlangeBracesDoubleStrut(g, MyStrut, Xo, Yo, MyG, SCL, SCL2, NN1, NN2, NN3, NN4)
                     End If
                 End If
                 '------------------------------------------------------------------------------------------------------------------------
@@ -474,8 +474,8 @@ Not_INIT:
                             ' loops run zero times. Because k is an Integer, the step is rounded
                             ' to whole pixels. Example: LuV = 2.5 at ScaleX = 20 gives ticks every
                             ' 50 pixels.
-                            If b2 > b1 Then
-                                Delta1 = Math.Max(MySP.LuV, 1.0#) * ScaleX : Delta2 = Math.Max(MySP.LuH, 1.0#) * ScaleX
+                            If b2 >= b1 Then
+                                Delta1 = Math.Max(Math.Max(MySP.LuV, 1.0#) * ScaleX, 1.0#) : Delta2 = Math.Max(Math.Max(MySP.LuH, 1.0#) * ScaleX, 1.0#)
                             Else
                                 Delta1 = -MySP.LuV * ScaleX : Delta2 = -MySP.LuH * ScaleX
                             End If
@@ -516,8 +516,13 @@ Not_INIT:
                         ' shifts 50 pixels left.
                         Xmsg = ((b1 + b2) / 2) - (mymsg.Length * 5) : Ymsg = ((Z1 + Z2) / 2) - (12)
                         g.DrawString(mymsg, MyFnt, MyB, CSng(Xmsg), CSng(Ymsg))
+                        MyFnt.Dispose()
                     End If
+                    gPath.Dispose()
                 End If
+                MyPen.Dispose()
+                BraceDashPen.Dispose()
+                MyB.Dispose()
 
             End Sub
 
