@@ -249,15 +249,21 @@ Partial Module MOD_3D_ProjectDraw
                     ' Y2 equals MyY here, so the label sits 12 px above the strut line.
                     MyY2 = CInt((MyY + Y2) / 2 - 12)
                     g.DrawString(LLo, F, StrushFillBrush, LLx, MyY2)
+                    F.Dispose()
 
 
                 End If
 
-                ' The pen is left at width 2, DimGray, when the sub returns.
+                ' The pen is reset to width 2, DimGray, before it is released.
                 Pk1.Width = 2
                 Pk1.Color = Color.DimGray
 
             End If
+
+            Pk1.Dispose()
+            Pk2.Dispose()
+            StrushFillBrush.Dispose()
+            MyPath.Dispose()
 
         End Sub
 
