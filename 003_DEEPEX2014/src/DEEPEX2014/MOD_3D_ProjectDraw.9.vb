@@ -42,13 +42,14 @@ Partial Module MOD_3D_ProjectDraw
                 MyZ = P3.ViewingHeight
 
                 Dim LZ As Double
-                ' Any exception here ends the loop silently, so the remaining segments are not
-                ' drawn; the show-all branch lets exceptions propagate.
+                ' A failing lowest-level lookup draws nothing. A segment that fails is skipped
+                ' and the remaining segments are still drawn.
                 Try
                     LZ = MOD_3D_Project.Project3D_Deep.Return_3D_LowestLevel(MyN, P3.WaleSegments, MyCurrentLevel, P3)
 
 
                     For i = 0 To W3.Count - 1
+                        Try
                         SS1 = Math.Min(MyN, W3(i).IsActive.GetUpperBound(0))
                         If W3(i).IsActive(SS1) Then
                             IsOnViewingLevel = False
@@ -61,6 +62,9 @@ Partial Module MOD_3D_ProjectDraw
                                                  MyG, MyI, Xo, Yo, P3.NODES_VAR, P3.HydraulicWalers, P3)
                             End If
                         End If
+                        Catch ex As Exception
+
+                        End Try
                     Next
                 Catch ex As Exception
 
