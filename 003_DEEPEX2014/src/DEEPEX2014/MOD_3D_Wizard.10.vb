@@ -264,6 +264,7 @@ Partial Module MOD_3D_Wizard
                     MyDS.Staging(II).S(0).Water.Zexc = FirstStageElev - PLevelL
 
                     MyDS.Staging(II).MyWall.Top = FirstStageElev
+                    MyDS.Staging(II).MyWall.MyWallIndex = SectionIndex
                     ' Math.Round rounds half to even, so 30 + 10.5 = 40.5 gives a wall of 40.
                     MyDS.Staging(II).MyWall.L = Math.Round(Expi + UserEm, 0)
 
@@ -369,14 +370,14 @@ Partial Module MOD_3D_Wizard
                     Next
 
                     ' A bench is added only when the ground is above the excavation top. The right
-                    ' side gets one only when GetNumberOfWalls exceeds 1.
+                    ' side gets one only when GetNumberOfWalls exceeds 0.
                     If EL_BOT > EL_TOP_EXC Then
 
                         'set the bench to Segment Size H
 
 
                         MyDS.SetBenchSurface(EL_TOP_EXC, EL_BOT, -1, 25.0, 0, 1, MyDS.GetNumberOfStages)
-                        If MyDS.GetNumberOfWalls > 1 Then
+                        If MyDS.GetNumberOfWalls > 0 Then
                             W_Count = MyDS.GetNumberOfWalls
                             MyDS.SetBenchSurface(EL_TOP_EXC, EL_BOT, 1, 25.0, W_Count, 1, MyDS.GetNumberOfStages)
                         End If
