@@ -84,6 +84,7 @@ Partial Module MOD_3D_Wizard
                     Dim vf2 As List(Of Node3D) = s.GenerateNodes()
                     If PointInPolygon(vf2, CP.X, CP.Y) Then
                         myNPF.RemoveAt(i)
+                        Exit For
                     End If
                 Next
             Next
@@ -260,6 +261,7 @@ Partial Module MOD_3D_Wizard
                     Dim vf2 As List(Of Node3D) = s.GenerateNodes()
                     If PointInPolygon(vf2, CP.X, CP.Y) Then
                         myNPF.RemoveAt(i)
+                        Exit For
                     End If
                 Next
             Next
@@ -327,6 +329,7 @@ Partial Module MOD_3D_Wizard
                 methodToMatch.Add(1)
                 Dim pN As Integer = -1
                 For Each p In vnpf
+                    pN += 1
                     If p.PT.Count > 1 Then
 
                         Dim iXP1 As New List(Of Integer)
