@@ -149,7 +149,7 @@ Partial Module MOD_3D_Wizard
                 If INDsectL.Count > 0 Then
                     IndPanCutL = INDsectL(0)
                 Else
-                    P3.AddNewDiaphragmWallSectionT(dL, "Edge Panel L", wL, wfK, OffsectK)
+                    P3.AddNewDiaphragmWallSectionT(dL, "Edge Panel L", wL, wfK, Offset_L)
                     IndPanCutL = P3.WallSections.GetUpperBound(0)
                 End If
             End If
@@ -588,10 +588,10 @@ Partial Module MOD_3D_Wizard
                 Dim WAT2 As New MOD_Surfaces3D.Surface3D With {.Name = "Water within excavation"}
                 WAT2.Type = 2 '0 water ; 1 earth ; 2 structure
                 ReDim WAT2.Zuser(Nwal), WAT2.IsActive(Nwal)
+                ArraySetVal(WAT2.IsActive, -1)
                 WAT2.IsActive(0) = False
                 WAT2.UsePerimeter = True
                 WAT2.iPER = S1.iPER
-                ArraySetVal(WAT2.IsActive, -1)
                 For i As Integer = 0 To Nwal
                     ' Water inside the excavation is kept no higher than the excavation surface at
                     ' each stage. For example, water 95 and excavation 92 give 92.
@@ -607,11 +607,11 @@ Partial Module MOD_3D_Wizard
                 Dim WAT2 As New MOD_Surfaces3D.Surface3D With {.Name = "Water within excavation"}
                 WAT2.Type = 2 '0 water ; 1 earth ; 2 structure
                 ReDim WAT2.Zuser(Nwal), WAT2.IsActive(Nwal)
+                ArraySetVal(WAT2.IsActive, -1)
                 WAT2.IsActive(0) = False
 
                 WAT2.UsePerimeter = True
                 WAT2.iPER = S1.iPER
-                ArraySetVal(WAT2.IsActive, -1)
                 For i As Integer = 0 To Nwal
                     ' The existing water array may be shorter than Nwal + 1, so its last entry is
                     ' reused for the later stages.
