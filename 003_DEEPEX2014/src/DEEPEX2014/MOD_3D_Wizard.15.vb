@@ -193,17 +193,16 @@ Partial Module MOD_3D_Wizard
                     End If
                     If i = numberOfOpenings - 2 Then
                         If Ring_RadiusR <> -1 Then
-                            ' This is the x of the centre of a ring of radius Ring_RadiusR that
-                            ' passes through the king panel ends at y = ±KingPanelLength. With
-                            ' Ring_RadiusR = 5 and KingPanelLength = 3 it is 4. It is an absolute
-                            ' x, not an offset from CatCenter_left.
+                            ' This is the x distance from the king panel ends to the centre of a
+                            ' ring of radius Ring_RadiusR that passes through those ends at y =
+                            ' ±KingPanelLength. With Ring_RadiusR = 5 and KingPanelLength = 3 it
+                            ' is 4. It is an offset from the panel ends, not from CatCenter_left.
                             Dim dz As Double = Math.Sqrt((Ring_RadiusR * Ring_RadiusR) - (KingPanelLength * KingPanelLength))
                             Dim LeftPoint11 As MOD_RC_Slab.Node3D = LeftPoint1.Clone
                             Dim LeftPoint22 As MOD_RC_Slab.Node3D = leftPoint2.Clone
-                            ' The mean of the two radii is passed as the right end radius, so 6
-                            ' and 4 give 5.
-                            Dim R2 As Double = Ring_RadiusR / 2 + Ring_Radius / 2
-                            Dim newCenter As New MOD_RC_Slab.Node3D(dz, CatCenter_left.Y, CatCenter_left.Z)
+                            ' The right ring radius is passed as the right end radius.
+                            Dim R2 As Double = Ring_RadiusR
+                            Dim newCenter As New MOD_RC_Slab.Node3D(CatCenter_left.X - WidthOFWall + dz, CatCenter_left.Y, CatCenter_left.Z)
                             Points3D_backRight = GetCaterpilarRightDifferentDimention(RightShape, LeftPoint11, LeftPoint22, R2, CatCenter_left, RightOffset, KingPanelLength, WidthOFWall, KingPanelwidth, RightLevelerWidth, rightLevelerOffset, EquallyAdjust, newCenter)
                         Else
                             ' right back
