@@ -251,7 +251,9 @@ Partial Module MOD_3D_Wizard
                         Next
                         msgWale = "Would you like to edit the new wale sections?"
                         If MsgBox(msgWale, vbYesNo, MyProgName & ": Edit new walers?") = vbYes Then
+                            ' The constructor shows the editor modally and applies its changes.
                             Dim FWAL As New FRM_WaleSections(iWaleList(0))
+                            FWAL.Dispose()
                             For Iwale As Integer = 0 To iWaleList.Count - 1
                                 iWaleList(Iwale) = Math.Min(iWaleList(Iwale), P3.WaleSections.Count - 1)
                             Next
