@@ -90,15 +90,21 @@ Partial Module MOD_3D_Wizard
                 Next
             Next
 maxindexfound:
+            ' No such pair means the whole chain lies within setedwidth. The stride then passes
+            ' the end, so only the first and last nodes are kept; a single node is kept once.
+            If maxindex = 0 Then
+                If Nodes.Count < 2 Then Return New List(Of MOD_RC_Slab.Node3D)(Nodes)
+                maxindex = Nodes.Count
+            End If
             If EquallyAdjust = False Then
                 ' With 10 nodes and maxindex 3, step1 = Floor(3.33) = 3, so indices 0, 3, 6 and 9
                 ' are kept.
                 Dim step1 As Integer = Math.Floor(CDbl(Nodes.Count) / CDbl(maxindex))
                 For indNODES = 0 To step1
-                    ' This check skips any index past the end of the list.
-                    If (indNODES * maxindex > Nodes.Count - 1) = False Then finalNodes.Add(Nodes(indNODES * maxindex))
+                    ' Only indices before the last are taken here; the last node is added once
+                    ' after the branches.
+                    If indNODES * maxindex < Nodes.Count - 1 Then finalNodes.Add(Nodes(indNODES * maxindex))
                 Next
-                finalNodes.Add(Nodes(Nodes.Count - 1))
             Else
                 Dim result As Integer = 0
                 Dim maxindexequal As Integer = 0
@@ -122,7 +128,7 @@ maxindexfound:
                     End If
                 Next
                 For indNODES = 0 To result
-                    If (indNODES * maxindexequal > Nodes.Count - 1) = False Then finalNodes.Add(Nodes(indNODES * maxindexequal))
+                    If indNODES * maxindexequal < Nodes.Count - 1 Then finalNodes.Add(Nodes(indNODES * maxindexequal))
                 Next
             End If
             finalNodes.Add(Nodes(Nodes.Count - 1))
