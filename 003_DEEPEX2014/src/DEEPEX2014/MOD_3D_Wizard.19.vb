@@ -474,8 +474,8 @@ Partial Module MOD_3D_Wizard
             End If
 
             If Not zUSER Is Nothing Then
-                ReDim TempSurch.Z(MaxST)
                 If zUSER.GetUpperBound(0) > 0 Then
+                    ReDim TempSurch.Z(MaxST)
                     Dim vecIndex As Integer = zUSER.GetUpperBound(1)
                     For I = 0 To MaxST
                         ' Each stage takes the lower of zUSER's two rows, with the column clamped
