@@ -52,6 +52,13 @@ Partial Module MOD_3D_Wizard
                 nEXIST = -1
             End Try
 
+            ' A point on an existing variable node stays on it; the flags are read before the
+            ' list is cleared.
+            Dim oldVAR(3) As Boolean, oldN1(3) As Integer
+            For I = 0 To Math.Min(nEXIST, 3)
+                oldN1(I) = PER.N1(I)
+                oldVAR(I) = PER.IsVAR(I) AndAlso NV IsNot Nothing AndAlso oldN1(I) >= 0 AndAlso oldN1(I) < NV.Count
+            Next
 
             'clean pointlist
             PER.PTS.Clear()
@@ -92,7 +99,7 @@ Partial Module MOD_3D_Wizard
             Else
                 'update the existing nodes
                 For I = 0 To Math.Min(nEXIST, 3)
-                    If Not PER.IsVAR(I) Then
+                    If Not oldVAR(I) Then
                         Dim ny As Integer = I
                         If NN.Count - 1 < I Then
                             NN.Add(New NODE(True) With {.Name = "N" & I, .X = xf(I), .Y = yf(I), .Z = zf(I)})
@@ -105,10 +112,11 @@ Partial Module MOD_3D_Wizard
                         NN(PER.N1(I)).Y = yf(I)
                         NN(PER.N1(I)).Z = zf(I)
                     Else
-                        ' A variable point writes to NV at the point index and sets only the first
+                        ' A variable point moves its own variable node and sets only the first
                         ' level Z(0).
-                        PER.PTS(I).NodeTAG = NV(I).TAG
-                        PER.PTS(I).N1 = I
+                        PER.PTS(I).NodeTAG = NV(oldN1(I)).TAG
+                        PER.PTS(I).N1 = oldN1(I)
+                        PER.PTS(I).IsVAR = True
                         NV(PER.N1(I)).X = xf(I)
                         NV(PER.N1(I)).Y = yf(I)
                         NV(PER.N1(I)).Z(0) = zf(I)
@@ -412,14 +420,14 @@ Partial Module MOD_3D_Wizard
                 ' fills the tags of the middle walers.
                 If EndWallSegmentIndex < 0 Then
                     'plug hole waler if full wale is applied
-                    I = SegsEndIndex + OffsetWS
+                    I = WLS.Count - 1
                     WLS(I).StartWalerTag = WLS(I - 1).Tag
                     WLS(I).StartWalerIndex = I - 1
                     WLS(I).EndWalerIndex = OffsetWS
                     WLS(I).EndWalerTag = WLS(OffsetWS).Tag
                     I = OffsetWS
-                    WLS(I).StartWalerIndex = SegsEndIndex + OffsetWS
-                    WLS(I).StartWalerTag = WLS(SegsEndIndex + OffsetWS).Tag
+                    WLS(I).StartWalerIndex = WLS.Count - 1
+                    WLS(I).StartWalerTag = WLS(WLS.Count - 1).Tag
                     WLS(I).EndWalerTag = WLS(I + 1).Tag
                     For J = OffsetWS + 1 To WLS.Count - 2
                         WLS(J).StartWalerIndex = J - 1
