@@ -145,8 +145,10 @@ Namespace DEEPEX2014
                 Dim POSoff As New List(Of Double)
                 POSoff.Add(s.OFFset1 - OFFsetDistanceAdj)
                 POSoff.Add(s.OFFset1 + OFFsetDistanceAdj)
-                Dim w As WaleSegment = P3.WaleSegments(s.WL1_Index)
-                Dim WaleLength As Double = w.ReturnLength(P3, False)
+                ' A first end on no wale (WL1_Index -1) gives Nothing, and only the second end is
+                ' processed.
+                Dim w As WaleSegment = If(s.WL1_Index >= 0 AndAlso s.WL1_Index < P3.WaleSegments.Count, P3.WaleSegments(s.WL1_Index), Nothing)
+                Dim WaleLength As Double = If(w IsNot Nothing, w.ReturnLength(P3, False), 0.0)
                 Dim CompLen As Double = s.Return_Length(P3)
                 ' The caller's offsetDistance is checked against half the strut length; when it is
                 ' larger the result is Nothing, not an empty list, so callers must handle both.
