@@ -312,7 +312,7 @@ Partial Module MOD_3D_Wizard
                 If IntersectionParallelLines Then
                     WALLITEM_STARTI = iWall2
                     WALLITEM_ENDI = 0
-                    WALLITEM_STEP = 1
+                    WALLITEM_STEP = -1
                 End If
 
                 Dim tempOffset2 As Double = 0
@@ -497,8 +497,8 @@ Partial Module MOD_3D_Wizard
             Dim mySteelCode As Steel_Code = MOD_SteelCodes.SteelCodes(P3.DesignSections(0).SteelCodeIndex)
             Dim Beam_Chk As Beam_Check = New Beam_Check
             Dim myBeam As SteelBeam = New SteelBeam
-            myBeam = MOD_3D_Project.Project3D.Struts(0).BM
-            Dim myMatIndex As Integer = MOD_3D_Project.Project3D.Struts(0).SteelMatIndex
+            myBeam = P3.Struts(0).BM
+            Dim myMatIndex As Integer = P3.Struts(0).SteelMatIndex
             myBeam.Type = 0
             myBeam.IsFlat = False
             Dim UnitSystem As Integer = P3.GeneralInfo.UnitSystem
