@@ -64,7 +64,7 @@ Partial Module MOD_3D_Wizard
                 iR11 = 1
                 FourND.Add(ND2(0))
                 iR12 = 2
-                FourND.Add(ND1(0))
+                FourND.Add(ND1(1))
                 iD2 = 3
                 IsOTHERSTART = True
 
@@ -246,9 +246,9 @@ Partial Module MOD_3D_Wizard
                         S3.GENERALTYPE = 3
                         S3.Name = "V-" & S1.Name & "-" & S2.Name & CountVV
                         S3.StartConnectionItemTag = Tag_1
-                        S3.OFFset1 = LA2(CountVV)
+                        S3.OFFset1 = LA(CountVV)
                         S3.EndConnectionItemTag = Tag_2
-                        S3.OFFset2 = LA(CountVV)
+                        S3.OFFset2 = LA2(CountVV)
                         S3.SetActiveState(MyN, iStages, True)
 
                         S3.UseWaleN1 = False
@@ -355,7 +355,7 @@ Partial Module MOD_3D_Wizard
                 If iWS < 0 Then Continue For
                 Dim WS As WallSegment = P3.WallPerimeters(iWP).SEGS(iWS)
                 Dim iDS As Integer = WS.GetDSindex(P3.WallPerimeters(iWP))
-                Dim iSup As Integer = w2.SP_Index
+                Dim iSup As Integer = w.SP_Index
                 Dim Sup As Support
                 ' Design section or support indices out of range skip this strut instead of
                 ' stopping the whole pass.
@@ -387,7 +387,7 @@ Partial Module MOD_3D_Wizard
                 Dim W2A As Double = AngW2 - AngS
                 W1A = NormalizeAngle(W1A)
                 If w2 IsNot Nothing Then W2A = NormalizeAngle(W2A)
-                AssignStrut3DprestressFromModel(s3, Sup, nST, W1A, w1Space, W2A, w2Space, 0, MaxPercentRatio)
+                AssignStrut3DprestressFromModel(s3, Sup, nST, W1A, w1Space, W2A, w2Space, SET_MODE, MaxPercentRatio)
                 IndexList.Add(index)
 
             Next
@@ -441,8 +441,15 @@ Partial Module MOD_3D_Wizard
             If Math.Round(Math.Sin(angW2), 3) <> 0 Then
                 Fx2 = (fW1 / Math.Abs(Math.Sin(angW2))) * spaceW2
             End If
-            ' The smaller of the two waler estimates governs.
-            Dim F3 As Double = Math.Min(Fx1, Fx2)
+            ' The smaller of the two nonzero waler estimates governs.
+            Dim F3 As Double
+            If Fx1 = 0 Then
+                F3 = Fx2
+            ElseIf Fx2 = 0 Then
+                F3 = Fx1
+            Else
+                F3 = Math.Min(Fx1, Fx2)
+            End If
             If SET_MODE = 1 Then F3 *= MaxPercentRatio
 
             ' Forces that round to zero leave the strut untouched. Others are rounded to one
