@@ -447,6 +447,7 @@ Partial Module MOD_3D_Wizard
                             Dim DA As Double = Math.Round(D1 - (DS / 2), 3)
                             For I2 = 1 To N
                                 DA += DS
+                                i += 1
                                 STR3D.Add(New Strut3DD(False, P3))
                                 k = STR3D.Count - 1
                                 Define_Strut3D(STR3D(k), (NameChar + CStr(i)), DA, DA, True, True, nOWL, nOWL + 2, iSTRUTsection, WLS(nOWL).N1, WLS(nOWL + 2).N2, Space, NumElev + MyN0, StrutSectionType, True, P3)
@@ -490,7 +491,7 @@ Partial Module MOD_3D_Wizard
                         If N = 0 Then
                             STR3D.Add(New Strut3DD(False, P3))
                             k = STR3D.Count - 1
-                            Define_Strut3D(STR3D(k), (NameChar + CStr(i)), 0.5 * (D1 + D2), 0.5 * (D1 + D2), True, True, nOWL, nOWL + 2, iSTRUTsection, WLS(nOWL).N1, WLS(nOWL + 2).N2, Space, NumElev + MyN0, StrutSectionType, True, P3)
+                            Define_Strut3D(STR3D(k), (NameChar + CStr(i)), 0.5 * (D1 + D2), 0.5 * (D1 + D2), True, True, nOWL + 1, nOWL + 3, iSTRUTsection, WLS(nOWL + 1).N1, WLS(nOWL + 3).N2, Space, NumElev + MyN0, StrutSectionType, True, P3)
                             For j = 0 To NumElev
                                 STR3D(k).IsActive(j + MyN0) = IsActive(j)
                             Next
