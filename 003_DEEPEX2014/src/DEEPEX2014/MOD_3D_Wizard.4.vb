@@ -58,14 +58,6 @@ Partial Module MOD_3D_Wizard
             N = Min(Pworld.PTS.Count - 1, 3)
             Pworld.RedimPreservePointList(3)
             Pworld.Name = "World Perimeter"
-            ' Every world point is rebound to variable node i, with N1 clamped to the last NV
-            ' index. NV must hold at least four entries for the TAG lookup.
-            For iNode = 0 To Pworld.PTS.Count - 1
-                Pworld.PTS(iNode).IsVAR = True
-                Pworld.PTS(iNode).N1 = Min(iNode, NV.Count - 1)
-                Pworld.PTS(iNode).NodeTAG = NV(iNode).TAG
-            Next iNode
-
             ' Existing points keep their node binding and only get new coordinates, with the
             ' offset reset to 0.
             For iNode = 0 To N
@@ -109,7 +101,8 @@ Partial Module MOD_3D_Wizard
             Dim xmin As Double, ymin As Double, xmax As Double, ymax As Double
             Dim iNode, N As Integer, m As Integer, i As Integer
             ' The box is seeded from node 0 of PERS(1), and the loop reads perimeters from index 1
-            ' and nodes from index 1.
+            ' and nodes from index 1. PERS(0) is the world perimeter itself (every caller passes
+            ' Perimeters3D with Pworld = Perimeters3D(0)), so it is left out of the box.
             Gen3D_SetXYCoordFromPerimeterNode(0, PERS(1), NN, NV, xmin, ymin)
             xmax = xmin
             ymax = ymin
@@ -168,6 +161,7 @@ Partial Module MOD_3D_Wizard
                     Dim Node = NV.Count - 1
                     Pworld.PTS(iNode).IsVAR = True
                     Pworld.PTS(iNode).N1 = Node
+                    Pworld.PTS(iNode).NodeTAG = NV(Node).TAG
                     NV(Node).X = xn(iNode)
                     NV(Node).Y = yn(iNode)
                     NV(Node).Z = New Double(0) {}
