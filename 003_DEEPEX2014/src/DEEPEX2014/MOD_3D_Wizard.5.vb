@@ -340,11 +340,11 @@ Partial Module MOD_3D_Wizard
 
             If Wales Is Nothing Then Return Nothing
             If Wales.Count = 0 Then Return Nothing
-            ' waleZ is the largest Z among the perimeter wales. The raker match below rounds both
+            ' waleZ is the smallest Z among the perimeter wales. The raker match below rounds both
             ' sides to 3 decimals.
             Dim waleZ As Double = Wales.Item(0).Z
             For Each wl In Wales
-                waleZ = Math.Max(waleZ, wl.Z)
+                waleZ = Math.Min(waleZ, wl.Z)
             Next
             'FINDS A STRUT ATTACHED TO THE RASTER WITH THE LOWEST WALE Z AT THE FULL PLAN LENGTH
             Dim RakerLeng As Double = -1
