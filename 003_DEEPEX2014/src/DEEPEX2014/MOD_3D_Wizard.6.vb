@@ -30,6 +30,7 @@ Partial Module MOD_3D_Wizard
                         Dim WallItemTopMaxElevation = WAS.TransformLocalCoordsToWorld(WallItemTopMaxLocalCoordinate).z
                         If Not FILLINED Then
                             EL_MAX = WallItemTopMaxElevation
+                            FILLINED = True
                         Else
                             EL_MAX = Math.Max(EL_MAX, WallItemTopMaxElevation)
                         End If
@@ -359,6 +360,7 @@ Partial Module MOD_3D_Wizard
                             For i = 0 To nst2
                                 If Z > ELsuplist(i) + eTOL Then
                                     A.ResetActivations(nst2, Math.Min(i + 1, nst2))
+                                    Exit For
                                 End If
                             Next
                         End If
@@ -375,6 +377,7 @@ Partial Module MOD_3D_Wizard
                             For i = 0 To nst2
                                 If Z > ELsuplist(i) + eTOL Then
                                     A.ResetActivations(nst2, Math.Min(i + 1, nst2))
+                                    Exit For
                                 End If
                             Next
                         End If
