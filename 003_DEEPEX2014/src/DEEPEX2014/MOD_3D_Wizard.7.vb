@@ -122,7 +122,7 @@ Partial Module MOD_3D_Wizard
                 End If
             Next i
             If OptEvenOutSupportSpacing Then
-                For i = i1 To N
+                For i = 0 To N
                     If SOE_SECS(i).SUP_EL.Count > 1 Then
                         i1 = i
                         i2 = SOEsectionTemporary.ReturnMatchingIndex(SOE_SECS, i1)
@@ -217,9 +217,9 @@ Partial Module MOD_3D_Wizard
 
             '*****GO THROUGH THE SEGMENTS OF THE WALL PERIMETER *******
             Dim DSINDEX_lowest = -1
-            ' Holds the upper bound before any section is added, so the top-wall search below also
-            ' covers the last section that already existed.
-            Dim DSINDEX_start As Int32 = P3.DesignSections.GetUpperBound(0)
+            ' Holds the index the first added section will take, so the top-wall search below
+            ' covers only new sections.
+            Dim DSINDEX_start As Int32 = P3.DesignSections.GetUpperBound(0) + 1
             Dim DSINDEX_end As Int32 = DSINDEX_start
             For Each Seg As WallSegment In WP.SEGS
                 ' Counts wall segments from 0 and is passed on as the segment index.
@@ -497,7 +497,10 @@ Partial Module MOD_3D_Wizard
                         If Sup.ConnectedAtStartType = 3 Then 'Ground Anchor
                             Dim ZCh As Double = Sup.GetStartEndNodes(P3.DesignSections, P3.NODES, 0, P3.WaleSegments, P3.WallPerimeters, True, P3)(0).Z
                             For j = 0 To n_STRING_MAX_ELEV
-                                If ZCh > ELEVATION_LIST(j) + eldt1 Then Sup.ResetActivations(n_STRING_MAX_ELEV, Math.Min(j + 1, n_STRING_MAX_ELEV))
+                                If ZCh > ELEVATION_LIST(j) + eldt1 Then
+                                    Sup.ResetActivations(n_STRING_MAX_ELEV, Math.Min(j + 1, n_STRING_MAX_ELEV))
+                                    Exit For
+                                End If
                             Next
                         End If
                     Next
@@ -508,7 +511,10 @@ Partial Module MOD_3D_Wizard
                         If Sup.ConnectedAtStartType = 3 Then 'Ground Anchor
                             Dim ZCh As Double = Sup.GetStartEndNodes(P3.DesignSections, P3.NODES, 0, P3.WaleSegments, P3.WallPerimeters, True, P3)(0).Z
                             For j = 0 To n_STRING_MAX_ELEV
-                                If ZCh > ELEVATION_LIST(j) + eldt1 Then Sup.ResetActivations(n_STRING_MAX_ELEV, Math.Min(j + 1, n_STRING_MAX_ELEV))
+                                If ZCh > ELEVATION_LIST(j) + eldt1 Then
+                                    Sup.ResetActivations(n_STRING_MAX_ELEV, Math.Min(j + 1, n_STRING_MAX_ELEV))
+                                    Exit For
+                                End If
                             Next
                         End If
                     Next
