@@ -67,7 +67,7 @@ Partial Module MOD_3D_Wizard
                 For Each Seg In WP.SEGS
                     iWS += 1
                     Dim S = Seg.GetSegmentDx(P3)
-                    Dim DZ_MoveBarcingLines As Double
+                    Dim DZ_MoveBarcingLines As Double = 0
                     Dim MoveBracinglineB As Boolean = False
 
                     If S IsNot Nothing Then
@@ -200,7 +200,7 @@ Partial Module MOD_3D_Wizard
                 For Each Seg In WP.SEGS
                     iWS += 1
                     Dim S = Seg.GetSegmentDx(P3)
-                    Dim DZ_MoveBarcingLines As Double
+                    Dim DZ_MoveBarcingLines As Double = 0
                     Dim MoveBracinglineB As Boolean = False
 
                     If S IsNot Nothing Then
@@ -232,10 +232,10 @@ Partial Module MOD_3D_Wizard
                                     it.useAbsoluteElevation = False
 
                                     Dim Z1 = myDTM_T.InterpolatePointElevationInTriangle(T0G.x, T0G.y, MyTrianglesG(0).id)
-                                    ' The item elevation is stored relative to OZ, the segment
-                                    ' origin elevation read before this segment was moved. With
+                                    ' The item elevation is stored relative to the segment
+                                    ' origin elevation after this segment was moved. With
                                     ' useAbsoluteElevation off, it is read as an offset.
-                                    it.Transform.Position.z = Z1 - OZ
+                                    it.Transform.Position.z = Z1 - S.Transform.Position.z
                                     it.Transform.Position.z = Round(it.Transform.Position.z, 3)
 
                                 End If
@@ -305,7 +305,7 @@ Partial Module MOD_3D_Wizard
 
 
                 Dim S = wp.SEGS(iWS).GetSegmentDx(P3)
-                Dim DZ_MoveBarcingLines As Double
+                Dim DZ_MoveBarcingLines As Double = 0
                 Dim MoveBracinglineB As Boolean = False
 
                 If S IsNot Nothing Then
