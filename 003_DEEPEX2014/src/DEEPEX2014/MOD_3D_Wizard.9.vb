@@ -120,6 +120,7 @@ Partial Class WizardDeepEX3D
                 ' curve.
                 Dim Nstart As Node3D = ProjectionPointAtPath(vPATH, x1, y1, InitialSegmentIndex)
                 Dim Nend As Node3D = ProjectionPointAtPath(vPATH, x2, y2, InitialSegmentIndex)
+                If Nstart Is Nothing OrElse Nend Is Nothing Then Exit Select
                 Dim L As Double = Node_DistancePlan(Nstart, Nend)
                 Dim tempStation As New StationTemplate
                 tempStation.Length = L
