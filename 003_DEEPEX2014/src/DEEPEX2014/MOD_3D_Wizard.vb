@@ -176,7 +176,7 @@ Partial Public Module MOD_3D_Wizard
                 'By default, for WizardGen, it fills the surface with the excavation
                 If IsCircularWizGen = False Then
                     If MyN0 > 0 Then
-                        For i = MyN0 To it + MyN0
+                        For i = 0 To MyN0 - 1
                             SUR(iSur).IsActive(i) = False
                             SUR(iSur).Zuser(i) = DS.Staging(0).S(0).SurfaceR(0).Y
                         Next
@@ -196,7 +196,7 @@ Partial Public Module MOD_3D_Wizard
                     End If
                 Else
                     If MyN0 > 0 Then
-                        For i = MyN0 To it + MyN0
+                        For i = 0 To MyN0 - 1
                             SUR(iSur).IsActive(i) = False
                             SUR(iSur).Zuser(i) = DS.Staging(0).S(0).GetSurfaceELleft
                         Next
@@ -291,7 +291,7 @@ Partial Public Module MOD_3D_Wizard
                 ''---------------CHECK FOR WALLSUPPORTS--------
 
                 For i = 0 To k
-                    If DS.Supports(i).IsPile = False And DS.Supports(i).WallIndex = iWall Or DS.Supports(i).WallIndexEnd = iWall Then
+                    If DS.Supports(i).IsPile = False And (DS.Supports(i).WallIndex = iWall Or DS.Supports(i).WallIndexEnd = iWall) Then
                         p1 += 1
                         ReDim Preserve wallsupports(p1)
                         wallsupports(p1) = i
@@ -629,7 +629,7 @@ Partial Public Module MOD_3D_Wizard
                                     P3.Slabs3D(jf).Z = DS.Supports(wallsupports(l)).Z
 
 
-                                    i = DS.Supports(wallsupports(l)).IsActive.GetUpperBound(0)
+                                    j = DS.Supports(wallsupports(l)).IsActive.GetUpperBound(0)
 #Disable Warning BC42016 ' Implicit conversion from 'Integer' to 'String'.
                                     ReDim Preserve P3.Slabs3D(jf).IsActive(j + MyN0)
 #Enable Warning BC42016 ' Implicit conversion from 'Integer' to 'String'.
