@@ -87,6 +87,7 @@ Partial Module MOD_3D_Wizard
                 SUR.Zuser(1) = ExcEL
                 P3.Surfaces3D.Add(SUR)
             Else
+                INDEX_3DS = iSUR
                 P3.Surfaces3D(iSUR).UsePerimeter = True
                 P3.Surfaces3D(iSUR).iPER = iPER
                 P3.Surfaces3D(iSUR) = P3.Surfaces3D(iSUR).SetDefault_ExcavationSurface(P3.NODES_VAR, P3.DesignSections(DS_INDEX), P3.NODES, P3.Perimeters3D(iPER), iPER, 1)
