@@ -327,7 +327,7 @@ Module MOD_ABUTMENT_PILE_CALCS
             For I = 0 To F.Piles.Count - 1 'pile numbers
                 PileSettlementCalculator.Analyze(P3, MySoils, DS, F.Piles(I).MyPile.MyPile, HA(I), RES(I), DS.BoringAtX(F.Piles(I).MyPile.X, 0, MySoils, P3.Borings, P3, False), LG(I), LTRAP(I), True, False, PRED(I).Pred)
                 If F.Piles(I).MyPile.IsHelical Then PileSettlementCalculator.SetPlatePYspringsHelicalTensionAllStages(MySoils, F.Piles(I).MyPile.MyPile, DS, HA(I), RES(I), P3.Borings, P3.HelicalAnchors)
-                For II = 0 To nStages - 1
+                For II = 0 To nStages
                     RES(I).Redim_LateralStageResults(RES(I).LateralPY(II), HA(I))
                 Next
             Next
@@ -363,7 +363,7 @@ Module MOD_ABUTMENT_PILE_CALCS
                 'include self weight of pile and projected settlement values
                 PF = HelicalPileResults.FindForceAtY(F.MyResults.PileRES(Pile).PYresponse(MyN), ReportedSettlY / Math.Abs(Math.Sin(RAD(F.Piles(Pile).MyPile.Angle))))
                 LL += PF * Math.Abs(Math.Sin(RAD(F.Piles(Pile).MyPile.Angle)))
-                MM += PF * F.Piles(Pile).localX
+                MM += PF * Math.Abs(Math.Sin(RAD(F.Piles(Pile).MyPile.Angle))) * F.Piles(Pile).localX
             Next
             ' This returns 0 when the force moment is 0, including when there are no piles.
             If MM <> 0.0 Then Return MM / LL
@@ -854,7 +854,7 @@ Module MOD_ABUTMENT_PILE_CALCS
                             SVEa = MODwater.Water_UatXYZ(0, DS, XL, Wdepth, Yg, DS.ProjectInfo)
                             Wdepth = MODwater.Water_EL(MyN, XR, DS, Nothing, DS.Staging(0).S(MyN))
                             SVEb = MODwater.Water_UatXYZ(0, DS, XR, Wdepth, Yg, DS.ProjectInfo)
-                            dQa = SVE(P3.Slabs, MyN, XL, Yg, Wdepth, SVEa, ST, MyB, MyW, True, DS.ProjectInfo.UnitSystem, MySoils, DS, False, DS.UseCustomLineMode, MOD_SoilCodes.SoilCodes(0), False, P3)
+                            dQa = SVE(P3.Slabs, MyN, XL, Yg, MODwater.Water_EL(MyN, XL, DS, Nothing, DS.Staging(0).S(MyN)), SVEa, ST, MyB, MyW, True, DS.ProjectInfo.UnitSystem, MySoils, DS, False, DS.UseCustomLineMode, MOD_SoilCodes.SoilCodes(0), False, P3)
                             dQb = SVE(P3.Slabs, MyN, XR, Yg, Wdepth, SVEb, ST, MyB, MyW, True, DS.ProjectInfo.UnitSystem, MySoils, DS, False, DS.UseCustomLineMode, MOD_SoilCodes.SoilCodes(0), False, P3)
                             ' There is one surcharge per surface segment, with end pressures from
                             ' SVE at base elevation. It is active only at stage MyN.
@@ -884,7 +884,7 @@ Module MOD_ABUTMENT_PILE_CALCS
                             SVEa = MODwater.Water_UatXYZ(0, DS, XL, Wdepth, Yg, DS.ProjectInfo)
                             Wdepth = MODwater.Water_EL(MyN, XR, DS, Nothing, DS.Staging(0).S(MyN))
                             SVEb = MODwater.Water_UatXYZ(0, DS, XR, Wdepth, Yg, DS.ProjectInfo)
-                            dQa = SVE(P3.Slabs, MyN, XL, Yg, Wdepth, SVEa, ST, MyB, MyW, True, DS.ProjectInfo.UnitSystem, MySoils, DS, False, DS.UseCustomLineMode, MOD_SoilCodes.SoilCodes(0), False, P3)
+                            dQa = SVE(P3.Slabs, MyN, XL, Yg, MODwater.Water_EL(MyN, XL, DS, Nothing, DS.Staging(0).S(MyN)), SVEa, ST, MyB, MyW, True, DS.ProjectInfo.UnitSystem, MySoils, DS, False, DS.UseCustomLineMode, MOD_SoilCodes.SoilCodes(0), False, P3)
                             dQb = SVE(P3.Slabs, MyN, XR, Yg, Wdepth, SVEb, ST, MyB, MyW, True, DS.ProjectInfo.UnitSystem, MySoils, DS, False, DS.UseCustomLineMode, MOD_SoilCodes.SoilCodes(0), False, P3)
                             Dim Q As New Surcharge
                             Q.RedimStages(DS.GetNumberOfStages)
