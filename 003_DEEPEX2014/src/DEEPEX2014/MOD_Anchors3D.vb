@@ -368,7 +368,7 @@ Public Module MOD_Anchors3D
 			Dim SP As Double
 			' Support spacing only applies to type 0 supports. Otherwise iOFF has no effect on the
 			' offset.
-			If wp_index1 >= 0 And DS(ds_Index1).Supports(wp_index1).Type = 0 Then
+			If wp_index1 >= 0 AndAlso DS(ds_Index1).Supports(wp_index1).Type = 0 Then
 				SP = DS(ds_Index1).Supports(wp_index1).S
 			Else
 				SP = 0
@@ -386,7 +386,7 @@ Public Module MOD_Anchors3D
 			WP1 = P3.WaleSegments(Me.WS_Index1).WP_Index
 			ds_Index1 = P3.WallPerimeters(WP1).DS_Index
 			wp_index1 = P3.WaleSegments(Me.WS_Index1).SP_Index
-			If wp_index1 >= 0 And DS(ds_Index1).Supports(wp_index1).Type = 0 Then
+			If wp_index1 >= 0 AndAlso DS(ds_Index1).Supports(wp_index1).Type = 0 Then
 				AA = DS(ds_Index1).Supports(wp_index1).Angle
 			Else
 				AA = Me.angleZ
@@ -474,6 +474,8 @@ Public Module MOD_Anchors3D
 					If Me.DetectPath Is Nothing Then Me.DetectPath = New DetectionPath(0, 0, 0, 0)
 					Me.DetectPath.GRP = New Drawing2D.GraphicsPath
 					Me.DetectPath.GRP.AddPath(Grp, True)
+					SLB.Dispose()
+					Grp.Dispose()
 
 					' Skips the line drawing but still reaches the stress label below.
 					GoTo 10
@@ -514,10 +516,13 @@ Public Module MOD_Anchors3D
 					If Me.IntersectedAnchorTAGS.Count > 0 Then
 						Dim LLL As New SolidBrush(Color.FromArgb(100, Color.Red))
 						g.FillPath(LLL, GPP)
+						LLL.Dispose()
 					Else
 						Dim LLL As New SolidBrush(Color.FromArgb(100, Color.Green))
 						g.FillPath(LLL, GPP)
+						LLL.Dispose()
 					End If
+					GPP.Dispose()
 				End If
 			End If
 
@@ -542,6 +547,12 @@ Public Module MOD_Anchors3D
 			g.DrawLine(MyPEN1, X3, Y3, X1, Y1)
 			DeterminePath(X1, Y1, X2, Y2, X3, Y3, MyTB(Me.TB_Index), MyI, MyG.ScaleX)
 10:
+			MyPEN1.Dispose()
+			MyBrush.Dispose()
+			If StartType = ConnectionType_SLAB3D Then
+				X3 = Xo + (Xs3(0) - mx1) * ReverseX * LS1
+				Y3 = Yo + (Ys3(0) - my1) * ReverseY * LS2
+			End If
 			' Stress labels appear only when 3 units (10 for UnitSystem 1) span at least 30 px.
 			' Example: metric ScaleX 10 shows them; 9 hides them.
 			Dim MIN_LL As Double = 3
@@ -599,7 +610,7 @@ Public Module MOD_Anchors3D
 			WPindex = P3.WaleSegments(Me.WS_Index1).WP_Index
 			N2 = P3.WallPerimeters(WPindex).DS_Index
 			SPindex1 = P3.WaleSegments(Me.WS_Index1).SP_Index
-			If SPindex1 >= 0 And DS(N2).Supports(SPindex1).Type = 0 Then
+			If SPindex1 >= 0 AndAlso DS(N2).Supports(SPindex1).Type = 0 Then
 				SP = DS(N2).Supports(SPindex1).S
 			Else
 				SP = 0
@@ -745,7 +756,7 @@ Public Module MOD_Anchors3D
 						TMP_NODES2 = W.GetStartEndNodes(NN, NV, WP, WLS, True)
 						If N2 = SIDE Then
 							OffDist = Me.Xoff2
-							If NodesMatchPlan(TMP_NODES1(1), TMP_NODES2(1), True) = False Then OffDist += Node_DistancePlan(TMP_NODES2(1), TMP_NODES1(1))
+							If NodesMatchPlan(TMP_NODES1(0), TMP_NODES2(0), True) = False Then OffDist += Node_DistancePlan(TMP_NODES2(0), TMP_NODES1(0))
 						Else
 							OffDist = L - Me.Xoff2
 							If NodesMatchPlan(TMP_NODES1(1), TMP_NODES2(1), True) = False Then OffDist += Node_DistancePlan(TMP_NODES2(1), TMP_NODES1(1))
@@ -900,8 +911,8 @@ Public Module MOD_Anchors3D
 			Dim DSINDEX As Int32 = WP(WPindex1).DS_Index
 			SPindex1 = WS(Me.WS_Index1).SP_Index
 			Dim SP As Double = 0
-			If DS(DSINDEX).Supports.Count - 1 < SPindex1 Then
-				If SPindex1 >= 0 And DS(DSINDEX).Supports(SPindex1).Type = 0 Then
+			If DS(DSINDEX).Supports.Count - 1 >= SPindex1 Then
+				If SPindex1 >= 0 AndAlso DS(DSINDEX).Supports(SPindex1).Type = 0 Then
 					SP = DS(DSINDEX).Supports(SPindex1).S
 				Else
 					SP = 0
@@ -1175,7 +1186,7 @@ Public Module MOD_Anchors3D
 			If N.Count = 0 Then Return False
 			X_START.Z = N(0).Z
 			If UseNode2() Then
-				X_END.Z = N(1).Z
+				X_END.Z = N(N.Count - 1).Z
 			End If
 			Return True
 		End Function
@@ -1550,7 +1561,7 @@ Public Module MOD_Anchors3D
 				Me.AttachStartPlateTag = "-1"
 			End If
 
-			If UseWale1() Then Me.ConnectedAtStartType = ConnectionType_Wale
+			If U2 Then Me.ConnectedAtStartType = ConnectionType_Wale
 		End Sub
 
 		''' <summary>
@@ -1694,7 +1705,7 @@ Public Module MOD_Anchors3D
 				Try
 					Dim countN As Int32 = iWaleOriginal.GetUpperBound(0)
 					For I1 = 0 To countN
-						If iWaleOriginal(I1) = N1 Then
+						If iWaleOriginal(I1) = Me.WS_Index1 Then
 							Me.WS_Index1 = iWaleOriginal(I1)
 							B = False
 							GoTo 20
@@ -1905,8 +1916,8 @@ Public Module MOD_Anchors3D
 			' above.
 			Try
 				If DS.Staging(0).S(STG).SoilCode_Use Then
-					gammaB4 = SoilCodes(DS.Staging(0).S(STG).SoilCode_Index).PileR(2).GammaB(SoilCodes(DS.Staging(0).S(MyN).SoilCode_Index).S(DS.Staging(0).S(STG).SoilCode_Case).RcombPiles)
-					gammaST = SoilCodes(DS.Staging(0).S(STG).SoilCode_Index).PileR(2).GammaST(SoilCodes(DS.Staging(0).S(MyN).SoilCode_Index).S(DS.Staging(0).S(STG).SoilCode_Case).RcombPiles)
+					gammaB4 = SoilCodes(DS.Staging(0).S(STG).SoilCode_Index).PileR(2).GammaB(SoilCodes(DS.Staging(0).S(STG).SoilCode_Index).S(DS.Staging(0).S(STG).SoilCode_Case).RcombPiles)
+					gammaST = SoilCodes(DS.Staging(0).S(STG).SoilCode_Index).PileR(2).GammaST(SoilCodes(DS.Staging(0).S(STG).SoilCode_Index).S(DS.Staging(0).S(STG).SoilCode_Case).RcombPiles)
 				End If
 				If DS.Staging(0).S(STG).UseMultipleCodes Then
 					gammaB3 = MYCODE.PileR(2).GammaB(0)
@@ -2183,7 +2194,7 @@ Public Module MOD_Anchors3D
 				If fy > 175 * E_F Then MatIndex = 3
 				CMat = C.C_TB.Strand_MAT(MatIndex)
 				SteelCost += CMat * Vsteel
-				STC.Ctb_MAT_Steel += SteelCost * CMat * kNTOKips
+				STC.Ctb_MAT_Steel += SteelCost * kNTOKips
 				STC.Ctb_MAT_Grout += VGROUT * C.C_TB.grout_MAT
 				STC.Ctb_INST_Grout += VGROUT * C.C_TB.grout_INST
 				If C.C_TB.Use_Header Then STC.Ctb_MAT_Header += (NHEADER * C.C_TB.Header)
