@@ -760,8 +760,8 @@ Public Module MOD_ArchingLEM
             Dim ArchingResult(Sh_ArchI.GetUpperBound(0)) As Double
             Dim SigmaH As Double
             Dim FSbasal As Double = -1 'calculated only at that node during soil spring activation 'else is calculated for each node and slows down the software
-            If DS.Staging(Windex).S(MyN).FS_BasalIsCalculated Then
-                FSbasal = DS.Staging(Windex).S(MyN).FS_BasalStability
+            If DS.Staging(Math.Max(Windex, 0)).S(MyN).FS_BasalIsCalculated Then
+                FSbasal = DS.Staging(Math.Max(Windex, 0)).S(MyN).FS_BasalStability
             End If
 
 
@@ -997,7 +997,7 @@ Public Module MOD_ArchingLEM
                         Next
                     Else
                         For I As Integer = iBtop To iT
-                            If I > iBtop Then
+                            If I >= iBtop Then
                                 yRat = (MyW.RES.EL(I) - ELtop) / nH
                                 If MyW.RES.EL(I) < ELsur Then
                                     FINALRED = ReturnArchingFactorBetweenSupports(yRat, Hstar, 0, 0.3)
