@@ -125,7 +125,7 @@ Partial Module MOD_BIM_JSON_Export
             ' give the origin (-0.4,0,0).
             If AllowCutStart = False Then
                 ' NO cutting at the start: the beam starts at the start node
-                result.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({NN1.X * UnitFactor},{NN1.Y * UnitFactor},{NN1.Z * UnitFactor}));")
+                result.AppendLine(FormattableString.Invariant($"#{entityId}= IFCCARTESIANPOINT(({NN1.X * UnitFactor},{NN1.Y * UnitFactor},{NN1.Z * UnitFactor}));"))
             Else
                 ' Calculate the unit vector along the waler
                 Dim startUnitVector As MOD_NodeClass.NODE = CVector.Clone(False)
@@ -134,7 +134,7 @@ Partial Module MOD_BIM_JSON_Export
                 startUnitVector.Z *= 1 / Length
 
                 ' Move the start point back along the waler by the extension length
-                result.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({((NN1.X * UnitFactor) - (startUnitVector.X * maxdimA))},{((NN1.Y * UnitFactor) - (startUnitVector.Y * maxdimA))},{((NN1.Z * UnitFactor) - (startUnitVector.Z * maxdimA))}));")
+                result.AppendLine(FormattableString.Invariant($"#{entityId}= IFCCARTESIANPOINT(({((NN1.X * UnitFactor) - (startUnitVector.X * maxdimA))},{((NN1.Y * UnitFactor) - (startUnitVector.Y * maxdimA))},{((NN1.Z * UnitFactor) - (startUnitVector.Z * maxdimA))}));"))
             End If
 
             Dim startCutPointOriginID As Integer = entityId
@@ -142,12 +142,12 @@ Partial Module MOD_BIM_JSON_Export
 
 
             ' Directional vectors
-            result.AppendLine($"#{entityId}= IFCDIRECTION(({CVector_normalized.X},{CVector_normalized.Y},{CVector_normalized.Z}));")
+            result.AppendLine(FormattableString.Invariant($"#{entityId}= IFCDIRECTION(({CVector_normalized.X},{CVector_normalized.Y},{CVector_normalized.Z}));"))
             Dim refDirectionID As Integer = entityId
             entityId += 1
 
             ' Directional vectors
-            result.AppendLine($"#{entityId}= IFCDIRECTION(({normalVector.X},{normalVector.Y},{normalVector.Z}));")
+            result.AppendLine(FormattableString.Invariant($"#{entityId}= IFCDIRECTION(({normalVector.X},{normalVector.Y},{normalVector.Z}));"))
             Dim axisDirectionID As Integer = entityId
             entityId += 1
 
@@ -186,7 +186,7 @@ Partial Module MOD_BIM_JSON_Export
 
             ' The extrusion starts at the placement origin, which is either NN1 or the pulled-back
             ' start point, and runs for beamLength.
-            result.AppendLine($"#{entityId}= IFCEXTRUDEDAREASOLID(#{profileRef},#{NPlacementID},#{NLocDID},{beamLength});")
+            result.AppendLine(FormattableString.Invariant($"#{entityId}= IFCEXTRUDEDAREASOLID(#{profileRef},#{NPlacementID},#{NLocDID},{beamLength});"))
             Dim outExtrudeID As Integer = entityId
             entityId += 1
 
@@ -245,7 +245,7 @@ Partial Module MOD_BIM_JSON_Export
                 ' the cut vector gives γ = π, a tangent of 0 and the square normal (0,0,-1). An
                 ' angle of 45° gives a tangent of -1 and the normal (0,1,-1). As the angle nears 0
                 ' the tangent grows without bound.
-                result.AppendLine($"#{entityId}= IFCDIRECTION(({0},{-TANgamma},{-1}));") 'plane normal direction pointing outward from column i.e away from column 1
+                result.AppendLine(FormattableString.Invariant($"#{entityId}= IFCDIRECTION(({0},{-TANgamma},{-1}));")) 'plane normal direction pointing outward from column i.e away from column 1
                 Dim startPointUpRefNormalID As Integer = entityId
                 entityId += 1
 
@@ -255,7 +255,7 @@ Partial Module MOD_BIM_JSON_Export
                 Dim cutPointWallExtrusion1OriginID As Integer
                 ' The origin was pulled back by maxdimA, so z = maxdimA in extrusion coordinates
                 ' is the NN1 position, and the start cut passes through the start node.
-                result.AppendLine($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,{maxdimA}));")
+                result.AppendLine(FormattableString.Invariant($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,{maxdimA}));"))
                 cutPointWallExtrusion1OriginID = entityId
                 entityId += 1
 
@@ -324,7 +324,7 @@ Partial Module MOD_BIM_JSON_Export
                 ' Unlike the start cut, this angle is measured against the horizontal
                 ' perpendicular, not the waler. An angle of 0 gives a tangent of 0 and a square
                 ' cut, and an angle near 90° makes the tangent grow without bound.
-                result.AppendLine($"#{entityId}= IFCDIRECTION(({0},{-tanEndGamma},{-1}));") 'plane normal direction pointing outward from column i.e away from column 1
+                result.AppendLine(FormattableString.Invariant($"#{entityId}= IFCDIRECTION(({0},{-tanEndGamma},{-1}));")) 'plane normal direction pointing outward from column i.e away from column 1
                 Dim endPointUpRefNormalID As Integer = entityId
                 entityId += 1
 
@@ -333,7 +333,7 @@ Partial Module MOD_BIM_JSON_Export
                 Dim cutPointWallEndExtrusionOriginID As Integer
                 ' With a start cut the origin sits maxdimA behind NN1; without one it sits at NN1.
                 ' In both cases z = beamLength - maxdimA lands on NN2.
-                result.AppendLine($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,{beamLength - maxdimA}));")
+                result.AppendLine(FormattableString.Invariant($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,{beamLength - maxdimA}));"))
                 cutPointWallEndExtrusionOriginID = entityId
                 entityId += 1
 
@@ -524,7 +524,7 @@ Partial Module MOD_BIM_JSON_Export
 
                 If AllowCutStart = False Then
 
-                    result.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({NN1.X * UnitFactor},{NN1.Y * UnitFactor},{NN1.Z * UnitFactor + beamYOffset}));")
+                    result.AppendLine(FormattableString.Invariant($"#{entityId}= IFCCARTESIANPOINT(({NN1.X * UnitFactor},{NN1.Y * UnitFactor},{NN1.Z * UnitFactor + beamYOffset}));"))
 
                 Else
                     ' create the unit vector along the waler
@@ -533,7 +533,7 @@ Partial Module MOD_BIM_JSON_Export
                     startUnitVector.Y *= 1 / Length
                     startUnitVector.Z *= 1 / Length
 
-                    result.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({((NN1.X * UnitFactor) - (startUnitVector.X * maxdimA))},{((NN1.Y * UnitFactor) - (startUnitVector.Y * maxdimA))},{(((NN1.Z * UnitFactor) + beamYOffset) - (startUnitVector.Z * maxdimA))}));")
+                    result.AppendLine(FormattableString.Invariant($"#{entityId}= IFCCARTESIANPOINT(({((NN1.X * UnitFactor) - (startUnitVector.X * maxdimA))},{((NN1.Y * UnitFactor) - (startUnitVector.Y * maxdimA))},{(((NN1.Z * UnitFactor) + beamYOffset) - (startUnitVector.Z * maxdimA))}));"))
 
                 End If
                 Dim startCutPointOriginID As Integer = entityId
@@ -541,12 +541,12 @@ Partial Module MOD_BIM_JSON_Export
 
 
                 ' Directional vectors
-                result.AppendLine($"#{entityId}= IFCDIRECTION(({CVector_normalized.X},{CVector_normalized.Y},{CVector_normalized.Z}));")
+                result.AppendLine(FormattableString.Invariant($"#{entityId}= IFCDIRECTION(({CVector_normalized.X},{CVector_normalized.Y},{CVector_normalized.Z}));"))
                 Dim refDirectionID As Integer = entityId
                 entityId += 1
 
                 ' Directional vectors
-                result.AppendLine($"#{entityId}= IFCDIRECTION(({normalVector.X},{normalVector.Y},{normalVector.Z}));")
+                result.AppendLine(FormattableString.Invariant($"#{entityId}= IFCDIRECTION(({normalVector.X},{normalVector.Y},{normalVector.Z}));"))
                 Dim axisDirectionID As Integer = entityId
                 entityId += 1
 
@@ -577,7 +577,7 @@ Partial Module MOD_BIM_JSON_Export
                 Dim NPlacementID As Integer = entityId
                 entityId += 1
 
-                result.AppendLine($"#{entityId}= IFCEXTRUDEDAREASOLID(#{profileRef},#{NPlacementID},#{NLocDID},{beamLength});")
+                result.AppendLine(FormattableString.Invariant($"#{entityId}= IFCEXTRUDEDAREASOLID(#{profileRef},#{NPlacementID},#{NLocDID},{beamLength});"))
                 Dim outExtrudeID As Integer = entityId
                 entityId += 1
 
@@ -613,7 +613,7 @@ Partial Module MOD_BIM_JSON_Export
 
                     Dim TANgamma As Double = Math.Tan(tiltGamma)
 
-                    result.AppendLine($"#{entityId}= IFCDIRECTION(({0},{-TANgamma},{-1}));") 'plane normal direction pointing outward from column i.e away from column 1
+                    result.AppendLine(FormattableString.Invariant($"#{entityId}= IFCDIRECTION(({0},{-TANgamma},{-1}));")) 'plane normal direction pointing outward from column i.e away from column 1
                     Dim startPointUpRefNormalID As Integer = entityId
                     entityId += 1
 
@@ -621,7 +621,7 @@ Partial Module MOD_BIM_JSON_Export
                     ' Local origin and normal plane
                     Dim cutPointWallExtrusion1OriginID As Integer
 
-                    result.AppendLine($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,{maxdimA}));")
+                    result.AppendLine(FormattableString.Invariant($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,{maxdimA}));"))
                     cutPointWallExtrusion1OriginID = entityId
                     entityId += 1
 
@@ -682,14 +682,14 @@ Partial Module MOD_BIM_JSON_Export
 
                     ' STEP3
                     Dim tanEndGamma As Double = Math.Tan(localEndZeroAnglelinAngle)
-                    result.AppendLine($"#{entityId}= IFCDIRECTION(({0},{-tanEndGamma},{-1}));") 'plane normal direction pointing outward from column i.e away from column 1
+                    result.AppendLine(FormattableString.Invariant($"#{entityId}= IFCDIRECTION(({0},{-tanEndGamma},{-1}));")) 'plane normal direction pointing outward from column i.e away from column 1
                     Dim endPointUpRefNormalID As Integer = entityId
                     entityId += 1
 
 
                     ' Local origin of the cutting plane
                     Dim cutPointWallEndExtrusionOriginID As Integer
-                    result.AppendLine($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,{beamLength - maxdimA}));")
+                    result.AppendLine(FormattableString.Invariant($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,{beamLength - maxdimA}));"))
                     cutPointWallEndExtrusionOriginID = entityId
                     entityId += 1
 
@@ -759,14 +759,14 @@ Partial Module MOD_BIM_JSON_Export
             Dim assemblyGUID As String = GenerateIFCGUID()
 
             ' The assembly takes the storey placement and has no representation. Its members are
-            ' tied to it only through the group record that follows.
-            result.AppendLine($"#{entityId}= IFCELEMENTASSEMBLY('{assemblyGUID}',#4,'{wsec.BM.DES}_ASSEMBLY','Multiple H-Beam Waler Assembly ({nBeams} beams)',$,#{storeyPlacementId},$,'NOTDEFINED',$);")
+            ' tied to it only through the aggregation record that follows.
+            result.AppendLine($"#{entityId}= IFCELEMENTASSEMBLY('{assemblyGUID}',#4,'{wsec.BM.DES}_ASSEMBLY','Multiple H-Beam Waler Assembly ({nBeams} beams)',$,#{storeyPlacementId},$,$,$,.NOTDEFINED.);")
             Dim assemblyId As Integer = entityId
             entityId += 1
 
-            ' collect child members and create a group linking to this assemby
-            result.AppendLine($"#{entityId}= IFCRELASSIGNSTOGROUP('{GenerateIFCGUID()}',#4,$,$,({String.Join(",", WALERList.Select(Function(id) $"#{id}"))}), $,#{assemblyId});")
-            ' The group record's id is not kept, and callers get the assembly id.
+            ' collect child members and create an aggregation linking them to this assemby
+            result.AppendLine($"#{entityId}= IFCRELAGGREGATES('{GenerateIFCGUID()}',#4,$,$,#{assemblyId},({String.Join(",", WALERList.Select(Function(id) $"#{id}"))}));")
+            ' The aggregation record's id is not kept, and callers get the assembly id.
             entityId += 1
 
             ' store the assembly and its id for future use
