@@ -126,7 +126,7 @@ Partial Module MOD_BIM_JSON_Export
 
                 If AllowCutStart = False Then
                     ' Position at NN1 (start node)
-                    ifcContent.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({NN1.X * scaleFactor},{NN1.Y * scaleFactor},{(NN1.Z * scaleFactor) + Zdpos}));")
+                    ifcContent.AppendLine(System.FormattableString.Invariant($"#{entityId}= IFCCARTESIANPOINT(({NN1.X * scaleFactor},{NN1.Y * scaleFactor},{(NN1.Z * scaleFactor) + Zdpos}));"))
                 Else
                     ' Move the start back along the waler by the cut allowance
                     Dim ForwardBeam As NODE = extrDir.Clone(False)
@@ -137,7 +137,7 @@ Partial Module MOD_BIM_JSON_Export
                     ForwardBeam.X *= (1.0 / magnitude)
                     ForwardBeam.Y *= (1.0 / magnitude)
                     ForwardBeam.Z *= (1.0 / magnitude)
-                    ifcContent.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({(NN1.X * scaleFactor) - (maxwidth * ForwardBeam.X)},{(NN1.Y * scaleFactor) - (maxwidth * ForwardBeam.Y)},{(NN1.Z * scaleFactor) + Zdpos - (maxwidth * ForwardBeam.Z)}));")
+                    ifcContent.AppendLine(System.FormattableString.Invariant($"#{entityId}= IFCCARTESIANPOINT(({(NN1.X * scaleFactor) - (maxwidth * ForwardBeam.X)},{(NN1.Y * scaleFactor) - (maxwidth * ForwardBeam.Y)},{(NN1.Z * scaleFactor) + Zdpos - (maxwidth * ForwardBeam.Z)}));"))
                 End If
                 Dim e1A As Integer = entityId
                 ' Every entity takes the current entityId and then advances it, so ids stay
@@ -146,10 +146,10 @@ Partial Module MOD_BIM_JSON_Export
 
 
                 'Position vector must be location of starting point in global coordinates.
-                ifcContent.AppendLine($"#{entityId}= IFCDIRECTION(({DXNormVect.X},{DXNormVect.Y},{DXNormVect.Z}));")
+                ifcContent.AppendLine(System.FormattableString.Invariant($"#{entityId}= IFCDIRECTION(({DXNormVect.X},{DXNormVect.Y},{DXNormVect.Z}));"))
                 Dim e1B As Integer = entityId
                 entityId += 1
-                ifcContent.AppendLine($"#{entityId}= IFCDIRECTION(({ProfPos.X},{ProfPos.Y},{ProfPos.Z}));")
+                ifcContent.AppendLine(System.FormattableString.Invariant($"#{entityId}= IFCDIRECTION(({ProfPos.X},{ProfPos.Y},{ProfPos.Z}));"))
                 Dim e1C As Integer = entityId
                 entityId += 1
 
@@ -180,7 +180,7 @@ Partial Module MOD_BIM_JSON_Export
 
                 ' e2B doubles as the extrusion direction, so the solid runs along local Z, which
                 ' the beam placement aligns with DXNormVect.
-                ifcContent.AppendLine($"#{entityId}= IFCEXTRUDEDAREASOLID(#{ChannelProfileId},#{AreaAxisas3D},#{e2B},{walerLength});")
+                ifcContent.AppendLine(System.FormattableString.Invariant($"#{entityId}= IFCEXTRUDEDAREASOLID(#{ChannelProfileId},#{AreaAxisas3D},#{e2B},{walerLength});"))
                 Dim extAreaId As Integer = entityId
                 entityId += 1
                 ' ====================================================================
@@ -210,12 +210,12 @@ Partial Module MOD_BIM_JSON_Export
                     Dim angRef_StartT = System.Math.Tan((System.Math.PI / 2) + angpRad_Start)
                     ' The normal has no local X part, so the cut plane only tilts about the
                     ' reference direction set from ProfPos.
-                    ifcContent.AppendLine($"#{entityId}= IFCDIRECTION(({0},{-angRef_StartT},{-1}));")
+                    ifcContent.AppendLine(System.FormattableString.Invariant($"#{entityId}= IFCDIRECTION(({0},{-angRef_StartT},{-1}));"))
                     Dim e7 As Integer = entityId
                     entityId += 1
 
                     ' Clip plane offset into the beam by the cut allowance
-                    ifcContent.AppendLine($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,{maxwidth}));")
+                    ifcContent.AppendLine(System.FormattableString.Invariant($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,{maxwidth}));"))
                     Dim e12 As Integer = entityId
                     entityId += 1
                     ' #12 is a fixed entity id outside the numbering kept by entityId; it must
@@ -267,13 +267,13 @@ Partial Module MOD_BIM_JSON_Export
                     ' perpendicular to the waler, so an angle of 0 gives a square end and 45
                     ' degrees gives the normal (0,-1,-1).
                     Dim angRef_EndT = System.Math.Tan(angpRad_End)
-                    ifcContent.AppendLine($"#{entityId}= IFCDIRECTION(({0},{-angRef_EndT},{-1}));")
+                    ifcContent.AppendLine(System.FormattableString.Invariant($"#{entityId}= IFCDIRECTION(({0},{-angRef_EndT},{-1}));"))
                     Dim SlopeCutNormal2 As Integer = entityId
                     entityId += 1
 
 
                     ' Clip plane placed the cut allowance before the end of the extrusion
-                    ifcContent.AppendLine($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,{walerLength - maxwidth}));")
+                    ifcContent.AppendLine(System.FormattableString.Invariant($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,{walerLength - maxwidth}));"))
                     Dim SlopeCutClipPlacement2 As Integer = entityId
                     entityId += 1
                     ifcContent.AppendLine($"#{entityId}= IFCAXIS2PLACEMENT3D(#{SlopeCutClipPlacement2},#{SlopeCutNormal2},#12);")
@@ -340,7 +340,7 @@ Partial Module MOD_BIM_JSON_Export
             entityId += 1
 
             ' Relationship of the beams to the assembly
-            ifcContent.AppendLine($"#{entityId}= IFCRELASSIGNSTOGROUP('{GenerateIFCGUID()}',#4,$,$,({String.Join(",", BeamsList.Select(Function(id) $"#{id}"))}), $,#{AssemblyID});")
+            ifcContent.AppendLine($"#{entityId}= IFCRELAGGREGATES('{GenerateIFCGUID()}',#4,$,$,#{AssemblyID},({String.Join(",", BeamsList.Select(Function(id) $"#{id}"))}));")
             entityId += 1
 
             ' Track which beams belong to this assembly for 3D viewer fallback
@@ -357,7 +357,7 @@ Partial Module MOD_BIM_JSON_Export
 
         ''' <summary>
         ''' Gets all beam entity IDs that belong to a specific waler assembly
-        ''' Enables 3D viewer fallback when IfcRelAssignsToGroup relationships are broken
+        ''' Enables 3D viewer fallback when IfcRelAggregates relationships are broken
         ''' </summary>
         ''' <param name="assemblyId">The assembly entity ID (e.g., 4201)</param>
         ''' <returns>List of beam entity IDs belonging to the assembly, or empty list if not found</returns>
