@@ -63,7 +63,7 @@ Partial Module MOD_BIM_JSON_Export
 
                         ' The association and the property link name the same walers, so both
                         ' statements must be written together for each group.
-                        sb.AppendLine($"#{entityId}= IFCRELASSOCIATESMATERIAL('{GenerateIFCGUID()}',#4,'Steel Waler Material Association','{materialName} steel for walers',({walerIfcRefs}),#{steelMatInfo.MaterialId});")
+                        sb.AppendLine($"#{entityId}= IFCRELASSOCIATESMATERIAL('{GenerateIFCGUID()}',#4,'Steel Waler Material Association','{materialName?.Replace("'", "''")} steel for walers',({walerIfcRefs}),#{steelMatInfo.MaterialId});")
                         entityId += 1
 
                         sb.AppendLine($"#{entityId}= IFCRELDEFINESBYPROPERTIES('{GenerateIFCGUID()}',#4,'Steel Waler Material Properties','Steel properties for walers',({walerIfcRefs}),#{steelMatInfo.PropertySetId});")
