@@ -246,7 +246,7 @@ Partial Module MOD_BIM_JSON_Export
             Dim WalerGUID As String = GenerateIFCGUID()
             ' #4 is a fixed entity reference taken as the owner history; the header must define
             ' it.
-            MyTxt.AppendLine(String.Format("#{0}= IFCBEAM('{1}',#4,'{2}','DeepEX Timber Waler',$,#{3},#{4},'Tag',$);", entityId, WalerGUID, mysec.Name, objPlacementId, productDefShapeId))
+            MyTxt.AppendLine(String.Format("#{0}= IFCBEAM('{1}',#4,'{2}','DeepEX Timber Waler',$,#{3},#{4},'Tag',$);", entityId, WalerGUID, mysec.Name?.Replace("'", "''"), objPlacementId, productDefShapeId))
             ' The beam id is returned through the ByRef walerId for the caller's relationships.
             walerId = entityId : entityId += 1
 
@@ -399,8 +399,8 @@ Partial Module MOD_BIM_JSON_Export
                 Dim LLength2 As Double = s.ReturnBaseWallLengthEND(wp, P3.DesignSections) * LConv
                 Dim LWidth As Double = s.ReturnBaseWallWidth(wp, P3.DesignSections) * LConv
                 ' The node Z values drop by each end's wall length so the box starts at the wall
-                ' base. A top at 0 with L1 = 12 puts n1 at -12, and the box then extrudes up by
-                ' max(L1, L2).
+                ' base. A top at 0 with L1 = 12 puts n1 at -12, and the box then extrudes from
+                ' the lower of the two bases up to the higher of the two tops.
                 n1.Z += -LLength1 : n2.Z += -LLength2
                 MyTxt = ExportDeepEX3DtoJSONBIM.ExportSingleWallElement(n1, n2, LLength1, LLength2, LWidth, s, wp, P3, WallPerimeterIndex, entityId, contextId, storeyPlacementId, allWallIds)
             Else
@@ -444,9 +444,9 @@ Partial Module MOD_BIM_JSON_Export
 
             ' Calculate actual wall length from start to end
             Dim wallLength As Double = Math.Sqrt((n2.X - n1.X) ^ 2 + (n2.Y - n1.Y) ^ 2)
-            ' A single box takes the larger of the two end heights, so a wall whose depth differs
-            ' between its ends is shown at the deeper one.
-            Dim wallHeight As Double = Math.Max(L1, L2)
+            ' A single box spans from the lower of the two end bases to the higher of the two end
+            ' tops, so a wall whose depth differs between its ends is shown at the deeper one.
+            Dim wallHeight As Double = Math.Max(n1.Z + L1, n2.Z + L2) - Math.Min(n1.Z, n2.Z)
 
             ' Ensure minimum dimensions for validity
             If wallLength < 0.001 Then wallLength = 0.001
@@ -484,7 +484,7 @@ Partial Module MOD_BIM_JSON_Export
             ' Calculate new origin point adjusted for profile centering
             Dim originX As Double = n1.X + dirX * wallLength * 0.5 + -normalX * thick * 0.5
             Dim originY As Double = n1.Y + dirY * wallLength * 0.5 + -normalY * thick * 0.5
-            Dim originZ As Double = n1.Z
+            Dim originZ As Double = Math.Min(n1.Z, n2.Z)
 
             ' Cartesian point for the adjusted origin
             MyTxt.AppendLine(String.Format("#{0}= IFCCARTESIANPOINT(({1},{2},{3}));",
