@@ -1,6 +1,7 @@
 Imports DEEPEX2014.MODmain
 Imports MathNet.Numerics
 Imports ClipperLib
+Imports System.Globalization
 Imports System.Text
 Imports System.Text.Json
 Imports Newtonsoft.Json.Linq
@@ -29,7 +30,7 @@ Partial Module MOD_BIM_JSON_Export
             content.AppendLine($"#{entityId}= IFCAXIS2PLACEMENT2D(#{centerPointRef},$);")
             Dim centerAxisRef As Integer = entityId : entityId += 1
 
-            content.AppendLine($"#{entityId}= IFCCIRCLEPROFILEDEF(.AREA.,'{concreteSection.Name}',#{centerAxisRef},{radius.ToString("F6")});")
+            content.AppendLine($"#{entityId}= IFCCIRCLEPROFILEDEF(.AREA.,'{concreteSection.Name?.Replace("'", "''")}',#{centerAxisRef},{radius.ToString("F6")});")
             entityId += 1
         End Sub
 
@@ -224,11 +225,11 @@ Partial Module MOD_BIM_JSON_Export
 
             ' The pile top point is given in the wall segment's coordinate frame, because the
             ' local placement below is relative to wallSegmentPlacementId.
-            output.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({localX},{localY},{localZ}));")
+            output.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({localX.ToString(CultureInfo.InvariantCulture)},{localY.ToString(CultureInfo.InvariantCulture)},{localZ.ToString(CultureInfo.InvariantCulture)}));")
             Dim pilePosId As Integer = entityId : entityId += 1
 
             ' Create directions for pile (vertical, perpendicular to wall)
-            output.AppendLine($"#{entityId}= IFCDIRECTION(({webNormalX},{webNormalY},0.0));")
+            output.AppendLine($"#{entityId}= IFCDIRECTION(({webNormalX.ToString(CultureInfo.InvariantCulture)},{webNormalY.ToString(CultureInfo.InvariantCulture)},0.0));")
             Dim pileLocalXId As Integer = entityId : entityId += 1
 
             ' Local Z points down, so a pile placed at localZ runs downward from that point.
@@ -252,7 +253,7 @@ Partial Module MOD_BIM_JSON_Export
             output.AppendLine($"#{entityId}= IFCAXIS2PLACEMENT3D(#{centerPointId},#{pileLocalZId},#{pileLocalXId});")
             Dim placementAxis2Id As Integer = entityId : entityId += 1
 
-            output.AppendLine($"#{entityId}= IFCEXTRUDEDAREASOLID(#{concreteProfileId},#{placementAxis2Id},#{pileLocalZId},{pileLength});")
+            output.AppendLine($"#{entityId}= IFCEXTRUDEDAREASOLID(#{concreteProfileId},#{placementAxis2Id},#{pileLocalZId},{pileLength.ToString(CultureInfo.InvariantCulture)});")
             Dim solidId As Integer = entityId : entityId += 1
 
             output.AppendLine($"#{entityId}= IFCSHAPEREPRESENTATION(#{contextId},'Body','SweptSolid',(#{solidId}));")
@@ -299,7 +300,7 @@ Partial Module MOD_BIM_JSON_Export
             Dim assemblyGuid = GenerateIFCGUID()
             ' The assembly shares itemPlacementId with the channels' parent placement and carries
             ' no shape of its own.
-            output.AppendLine($"#{entityId}= IFCELEMENTASSEMBLY('{assemblyGuid}',#4,'{baseName}_DOUBLE_CHANNEL','Double Channel Back-to-Back Assembly',$,#{itemPlacementId},$,'NOTDEFINED',$);")
+            output.AppendLine($"#{entityId}= IFCELEMENTASSEMBLY('{assemblyGuid}',#4,'{baseName}_DOUBLE_CHANNEL','Double Channel Back-to-Back Assembly',$,#{itemPlacementId},$,$,.NOTDEFINED.,.NOTDEFINED.);")
             Dim itemElementAssemblyId As Integer = entityId : entityId += 1
 
             output.AppendLine($"#{entityId}= IFCRELAGGREGATES('{GenerateIFCGUID()}',#4,'Channel Assembly','Groups back-to-back channels',#{itemElementAssemblyId},(#{backChannelId},#{frontChannelId}));")
@@ -457,7 +458,7 @@ Partial Module MOD_BIM_JSON_Export
 
             ' MAPPED TRANSFORMATION without rotation
             ' First mapped channel at negative offset
-            output.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({(-clearance / 2.0).ToString("F6")},0.0,0.0));")
+            output.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({(-(steelBeam.D * convDX + clearance) / 2.0).ToString("F6")},0.0,0.0));")
             Dim backPosId As Integer = entityId : entityId += 1
 
             ' Axes left as $ keep the base orientation, and a scale of 1.0 keeps the original
@@ -466,7 +467,7 @@ Partial Module MOD_BIM_JSON_Export
             Dim backTransformId As Integer = entityId : entityId += 1
 
             ' Second mapped channel at positive offset with rotation and vertical flip
-            output.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({(clearance / 2.0).ToString("F6")},0.0,0.0));")
+            output.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({((steelBeam.D * convDX + clearance) / 2.0).ToString("F6")},0.0,0.0));")
             Dim frontPosId As Integer = entityId : entityId += 1
 
             ' Direction to flip the channel vertically (C-channel pointing down instead of up)
