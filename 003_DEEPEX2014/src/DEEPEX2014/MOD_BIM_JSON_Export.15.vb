@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Globalization
 Imports System.Text
 Imports System.Text.Json
 Imports System.Text.Json.Serialization
@@ -97,7 +98,7 @@ Partial Module MOD_BIM_JSON_Export
                 Dim y As Double = innerRadius * Math.Sin(angle)
 
                 ' Bottom point of the bar
-                result.AppendLine(($"#{entityId}= IFCCARTESIANPOINT(({x.ToString("F6")},{y.ToString("F6")},0.0));"))
+                result.AppendLine(($"#{entityId}= IFCCARTESIANPOINT(({x.ToString("F6", CultureInfo.InvariantCulture)},{y.ToString("F6", CultureInfo.InvariantCulture)},0.0));"))
                 ' Each entity takes the current entityId and then advances it. Later lines refer
                 ' back by these ids, so the order of steps fixes the numbering. Because entityId
                 ' is ByRef, the caller continues from the advanced value.
@@ -105,7 +106,7 @@ Partial Module MOD_BIM_JSON_Export
                 entityId += 1
 
                 ' Top point of the bar  
-                result.AppendLine(($"#{entityId}= IFCCARTESIANPOINT(({x.ToString("F6")},{y.ToString("F6")},{wallLength.ToString("F6")}));"))
+                result.AppendLine(($"#{entityId}= IFCCARTESIANPOINT(({x.ToString("F6", CultureInfo.InvariantCulture)},{y.ToString("F6", CultureInfo.InvariantCulture)},{wallLength.ToString("F6", CultureInfo.InvariantCulture)}));"))
                 Dim topPointId As Integer = entityId
                 entityId += 1
 
@@ -149,7 +150,7 @@ Partial Module MOD_BIM_JSON_Export
                 Dim barDescription As String = $"{rs.R.Name} D{rs.R.D}mm longitudinal reinforcement bar #{i + 1} of {rs.N}"
                 ' The nominal diameter is written as the unscaled rs.R.D, while the swept radius
                 ' uses the scaled value. The second attribute always references entity #4.
-                result.AppendLine(($"#{entityId}= IFCREINFORCINGBAR('{barGuid}',#4,'{name}','{barDescription}',$,#{placementId},#{pdShapeId},$,'{rs.R.Standard}',{rs.R.D});"))
+                result.AppendLine(($"#{entityId}= IFCREINFORCINGBAR('{barGuid}',#4,'{name}','{barDescription}',$,#{placementId},#{pdShapeId},$,'{rs.R.Standard}',{rs.R.D.ToString(CultureInfo.InvariantCulture)});"))
 
                 Dim rebarId As Integer = entityId
                 entityId += 1
@@ -274,12 +275,12 @@ Partial Module MOD_BIM_JSON_Export
                 Dim barStartY As Double = startY + posZOffset
 
                 ' Bottom point of the bar
-                result.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({barStartX.ToString("F6")},{barStartY.ToString("F6")},0.0));")
+                result.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({barStartX.ToString("F6", CultureInfo.InvariantCulture)},{barStartY.ToString("F6", CultureInfo.InvariantCulture)},0.0));")
                 Dim bottomPointId As Integer = entityId
                 entityId += 1
 
                 ' Top point of the bar  
-                result.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({barStartX.ToString("F6")},{barStartY.ToString("F6")},{wallLength.ToString("F6")}));")
+                result.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({barStartX.ToString("F6", CultureInfo.InvariantCulture)},{barStartY.ToString("F6", CultureInfo.InvariantCulture)},{wallLength.ToString("F6", CultureInfo.InvariantCulture)}));")
                 Dim topPointId As Integer = entityId
                 entityId += 1
 
@@ -360,8 +361,9 @@ Partial Module MOD_BIM_JSON_Export
             ' The tie path is derived from the first top set. With C = 0.06, bar D = 0.02 and tie
             ' D = 0.01 (after scaling), CoverDistance = 0.06 - 0.01 - 0.005 = 0.045. For a 1.0
             ' diameter this gives circleRadius 0.455, so the tie's inner face at 0.45 just touches
-            ' the bars' outer face at 0.44 + 0.01. RStop must hold at least one set here, because
-            ' this line indexes it without a check.
+            ' the bars' outer face at 0.44 + 0.01. Without any top set there is no reference
+            ' cover, so no ties are written.
+            If concreteSection.RStop Is Nothing OrElse concreteSection.RStop.Length = 0 Then Return ""
             Dim CoverDistance As Double = (concreteSection.RStop(0).C -
                  concreteSection.RStop(0).R.D / 2 -
                  concreteSection.Rv.D / 2) * UnitDiv
@@ -390,7 +392,7 @@ Partial Module MOD_BIM_JSON_Export
                     Dim x As Double = circleRadius * Math.Cos(angle)
                     Dim y As Double = circleRadius * Math.Sin(angle)
 
-                    result.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({x.ToString("F6")},{y.ToString("F6")},{tieElevation.ToString("F6")}));")
+                    result.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({x.ToString("F6", CultureInfo.InvariantCulture)},{y.ToString("F6", CultureInfo.InvariantCulture)},{tieElevation.ToString("F6", CultureInfo.InvariantCulture)}));")
                     pointsOnCircle.Add(entityId)
                     entityId += 1
                 Next
