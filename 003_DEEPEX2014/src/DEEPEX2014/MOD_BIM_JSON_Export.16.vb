@@ -1,6 +1,7 @@
 Imports DeepEx2.Extensions
 Imports System.Runtime.InteropServices
 Imports System.Text
+Imports System.Globalization
 Imports DEEPEX2014
 
 Namespace DEEPEX2014
@@ -116,7 +117,7 @@ Partial Module MOD_BIM_JSON_Export
                concreteSection.Tsection_RBside.D > 0 AndAlso concreteSection.Tsection_RBspace > 0 Then
                 ' Left web side
                 Dim xLeftSide = -Wb / 2 + concreteSection.RSbot(0).C * cnvXf
-                Dim xRightSide = Wb / 2 - concreteSection.RStop(0).C * cnvXf
+                Dim xRightSide = Wb / 2 - concreteSection.RSbot(0).C * cnvXf
                 ' Calculate start and end Y for side bars (from bottom to top, with spacing)
                 Dim yStartSide = yBottomLayer1 + concreteSection.Tsection_RBspace * cnvXf
                 ' Side bars start one spacing above the bottom or second web layer and stop one
@@ -276,9 +277,10 @@ Partial Module MOD_BIM_JSON_Export
                 ' Calculate start and end Y for side bars (from top to bottom, with spacing)
                 Dim yStartSide = yBottomWeb - concreteSection.Tsection_RBspace * cnvXf
                 Dim yEndSide = yBottomFlange + concreteSection.Tsection_RBspace * cnvXf
-                ' Side bars run downward here, so the start is above the end and the span is taken
-                ' as an absolute value before rounding the count.
-                Dim nBarsSide As Integer = (Math.Abs(yEndSide - yStartSide) / (concreteSection.Tsection_RBspace * cnvXf))
+                ' Side bars run downward here, so the span is taken as start minus end before
+                ' rounding the count. A negative span gives a count below 1, and the side bars are
+                ' then skipped.
+                Dim nBarsSide As Integer = ((yStartSide - yEndSide) / (concreteSection.Tsection_RBspace * cnvXf))
 
                 If nBarsSide >= 1 Then
                     ' Light vertical side bars on left and right
@@ -400,7 +402,7 @@ Partial Module MOD_BIM_JSON_Export
                 End If
 
                 ' Create points for top and bottom of the rebar
-                sb.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({xPos.ToString("F6")},{yPos.ToString("F6")},0.0));")
+                sb.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({xPos.ToString("F6", CultureInfo.InvariantCulture)},{yPos.ToString("F6", CultureInfo.InvariantCulture)},0.0));")
                 ' Each id is read before the counter moves, so later entities can refer back to
                 ' it. Reordering these lines would break the references.
                 Dim startPointId As Integer = entityId
@@ -408,7 +410,7 @@ Partial Module MOD_BIM_JSON_Export
 
                 ' The axis runs from z 0 to wallLength, so every bar is straight and runs the full
                 ' wall length.
-                sb.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({xPos.ToString("F6")},{yPos.ToString("F6")},{wallLength.ToString("F6")}));")
+                sb.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({xPos.ToString("F6", CultureInfo.InvariantCulture)},{yPos.ToString("F6", CultureInfo.InvariantCulture)},{wallLength.ToString("F6", CultureInfo.InvariantCulture)}));")
                 Dim endPointId As Integer = entityId
                 entityId += 1
 
@@ -418,7 +420,7 @@ Partial Module MOD_BIM_JSON_Export
                 entityId += 1
 
                 ' Create circular profile for sweep
-                sb.AppendLine($"#{entityId}= IFCSWEPTDISKSOLID(#{polylineId},{rebarRadius.ToString("F6")},$,$,$);")
+                sb.AppendLine($"#{entityId}= IFCSWEPTDISKSOLID(#{polylineId},{rebarRadius.ToString("F6", CultureInfo.InvariantCulture)},$,$,$);")
                 Dim sweptSolidId As Integer = entityId
                 entityId += 1
 
@@ -449,7 +451,7 @@ Partial Module MOD_BIM_JSON_Export
                 Dim rebarName As String = $"CoordRebar_{setIndex}_{i}_{rb.Name}_D{rb.D}"
                 Dim description As String = $"{rb.Name} D{rb.D}mm coordinate-based reinforcement bar #{i + 1} of {nBARS}"
 
-                sb.AppendLine($"#{entityId}= IFCREINFORCINGBAR('{guid}',#4,'{rebarName}','{description}',$,#{placementId},#{productDefId},$,'{rb.Standard}',{rb.D});")
+                sb.AppendLine($"#{entityId}= IFCREINFORCINGBAR('{guid}',#4,'{rebarName}','{description}',$,#{placementId},#{productDefId},$,'{rb.Standard}',{rb.D.ToString(CultureInfo.InvariantCulture)});")
                 Dim rebarEntityId As Integer = entityId
                 entityId += 1
 
@@ -549,11 +551,11 @@ Partial Module MOD_BIM_JSON_Export
 
 
                 ' Create points for top and bottom of the rebar
-                sb.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({xPos.ToString("F6")},{yPos.ToString("F6")},0.0));")
+                sb.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({xPos.ToString("F6", CultureInfo.InvariantCulture)},{yPos.ToString("F6", CultureInfo.InvariantCulture)},0.0));")
                 Dim startPointId As Integer = entityId
                 entityId += 1
 
-                sb.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({xPos.ToString("F6")},{yPos.ToString("F6")},{wallLength.ToString("F6")}));")
+                sb.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({xPos.ToString("F6", CultureInfo.InvariantCulture)},{yPos.ToString("F6", CultureInfo.InvariantCulture)},{wallLength.ToString("F6", CultureInfo.InvariantCulture)}));")
                 Dim endPointId As Integer = entityId
                 entityId += 1
 
@@ -563,7 +565,7 @@ Partial Module MOD_BIM_JSON_Export
                 entityId += 1
 
                 ' Create circular profile for sweep
-                sb.AppendLine($"#{entityId}= IFCSWEPTDISKSOLID(#{polylineId},{rebarRadius.ToString("F6")},$,$,$);")
+                sb.AppendLine($"#{entityId}= IFCSWEPTDISKSOLID(#{polylineId},{rebarRadius.ToString("F6", CultureInfo.InvariantCulture)},$,$,$);")
                 Dim sweptSolidId As Integer = entityId
                 entityId += 1
 
@@ -594,7 +596,7 @@ Partial Module MOD_BIM_JSON_Export
                 Dim rebarName As String = $"LayerRebar_{layerIndex}_{i}_{layer.R.Name}_D{layer.R.D}"
                 Dim description As String = $"{layer.R.Name} D{layer.R.D}mm layer reinforcement bar #{i + 1} of {layer.nBars}"
 
-                sb.AppendLine($"#{entityId}= IFCREINFORCINGBAR('{guid}',#4,'{rebarName}','{description}',$,#{placementId},#{productDefId},$,'{layer.R.Standard}',{layer.R.D});")
+                sb.AppendLine($"#{entityId}= IFCREINFORCINGBAR('{guid}',#4,'{rebarName}','{description}',$,#{placementId},#{productDefId},$,'{layer.R.Standard}',{layer.R.D.ToString(CultureInfo.InvariantCulture)});")
                 Dim rebarEntityId As Integer = entityId
                 entityId += 1
 
