@@ -1,3 +1,4 @@
+Imports System.Globalization
 Imports System.IO
 Imports System.Text
 Imports Newtonsoft.Json
@@ -61,11 +62,11 @@ Partial Module MOD_BIM_JSON_Export
                 Dim barY As Double = layer.Y1 * convl + layerRadius * Math.Sin(currentAngle)
 
                 ' Create simple linear polyline from Z=0 to Z=wallLength with constant X,Y
-                stepContent.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({barX.ToString("F6")},{barY.ToString("F6")},0.0));")
+                stepContent.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({barX.ToString("F6", CultureInfo.InvariantCulture)},{barY.ToString("F6", CultureInfo.InvariantCulture)},0.0));")
                 ' Each entity is written with the current entityId, which is then captured and
                 ' incremented. On return the ByRef entityId is therefore the next free id. Every
-                ' arc bar uses 16 ids: nine for geometry, placement and the bar, and seven for its
-                ' properties. Four bars consume 64.
+                ' arc bar uses 18 ids: eleven for geometry, placement and the bar, and seven for its
+                ' properties. Four bars consume 72.
                 Dim point1Id As Integer = entityId
                 entityId += 1
 
@@ -104,7 +105,15 @@ Partial Module MOD_BIM_JSON_Export
                 entityId += 1
 
                 ' Create local placement for the bar (at origin, geometry handles the positioning)
-                stepContent.AppendLine($"#{entityId}= IFCLOCALPLACEMENT(#{wallPlacementId},$);")
+                stepContent.AppendLine($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,0.0));")
+                Dim barOriginId As Integer = entityId
+                entityId += 1
+
+                stepContent.AppendLine($"#{entityId}= IFCAXIS2PLACEMENT3D(#{barOriginId},$,$);")
+                Dim barAxisPlacementId As Integer = entityId
+                entityId += 1
+
+                stepContent.AppendLine($"#{entityId}= IFCLOCALPLACEMENT(#{wallPlacementId},#{barAxisPlacementId});")
                 Dim barPlacementId As Integer = entityId
                 entityId += 1
 
@@ -117,7 +126,7 @@ Partial Module MOD_BIM_JSON_Export
 
                 ' #4 is used as the owner history of every rooted entity here, so the file must
                 ' hold the owner history at #4.
-                stepContent.AppendLine($"#{entityId}= IFCREINFORCINGBAR('{barGUID}',#4,'{barName}','{barDescription}',$,#{barPlacementId},#{productDefShapeId},$,'{layer.R.Standard}',{layer.R.D});")
+                stepContent.AppendLine($"#{entityId}= IFCREINFORCINGBAR('{barGUID}',#4,'{barName}','{barDescription}',$,#{barPlacementId},#{productDefShapeId},$,'{layer.R.Standard}',{layer.R.D.ToString("F6", CultureInfo.InvariantCulture)},$,$,$,$);")
                 Dim barEntityId As Integer = entityId
                 entityId += 1
 
@@ -147,7 +156,7 @@ Partial Module MOD_BIM_JSON_Export
             Dim propertyList As New List(Of Integer)
 
             ' Nominal diameter
-            stepContent.AppendLine($"#{entityId}= IFCPROPERTYSINGLEVALUE('NominalDiameter',$,IFCREAL({layer.R.D}),$);")
+            stepContent.AppendLine($"#{entityId}= IFCPROPERTYSINGLEVALUE('NominalDiameter',$,IFCREAL({layer.R.D.ToString("F6", CultureInfo.InvariantCulture)}),$);")
             propertyList.Add(entityId)
             entityId += 1
 
@@ -273,7 +282,7 @@ Partial Module MOD_BIM_JSON_Export
                 ' Create closed polyline for this tie
                 Dim tiePointList As String = String.Join(",", profilePointIds.Select(Function(id) $"#{id}"))
                 ' The list has five entries with the first id repeated last, so the swept path is
-                ' a closed loop in the plane Z = tieElevation. Each tie uses 21 ids: eleven for
+                ' a closed loop in the plane Z = tieElevation. Each tie uses 23 ids: thirteen for
                 ' geometry, placement and the bar, and ten for its properties.
                 stepContent.AppendLine($"#{entityId}= IFCPOLYLINE(({tiePointList}));")
                 Dim polylineId As Integer = entityId
@@ -300,7 +309,15 @@ Partial Module MOD_BIM_JSON_Export
                 entityId += 1
 
                 ' Create local placement for the bar (at origin, geometry handles the positioning)
-                stepContent.AppendLine($"#{entityId}= IFCLOCALPLACEMENT(#{wallPlacementId},$);")
+                stepContent.AppendLine($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,0.0));")
+                Dim barOriginId As Integer = entityId
+                entityId += 1
+
+                stepContent.AppendLine($"#{entityId}= IFCAXIS2PLACEMENT3D(#{barOriginId},$,$);")
+                Dim barAxisPlacementId As Integer = entityId
+                entityId += 1
+
+                stepContent.AppendLine($"#{entityId}= IFCLOCALPLACEMENT(#{wallPlacementId},#{barAxisPlacementId});")
                 Dim barPlacementId As Integer = entityId
                 entityId += 1
 
@@ -309,7 +326,7 @@ Partial Module MOD_BIM_JSON_Export
                 Dim tieName As String = $"RectTie_{tieIndex}_{tieRebar.Name}_D{tieRebar.D}"
                 Dim tieDescription As String = $"{tieRebar.Name} D{tieRebar.D}mm rectangular tie #{tieIndex + 1} at Z={tieElevation.ToString("F3")}m"
 
-                stepContent.AppendLine($"#{entityId}= IFCREINFORCINGBAR('{tieGUID}',#4,'{tieName}','{tieDescription}',$,#{barPlacementId},#{productDefShapeId},$,'{tieRebar.Standard}',{tieRebar.D});")
+                stepContent.AppendLine($"#{entityId}= IFCREINFORCINGBAR('{tieGUID}',#4,'{tieName}','{tieDescription}',$,#{barPlacementId},#{productDefShapeId},$,'{tieRebar.Standard}',{tieRebar.D.ToString("F6", CultureInfo.InvariantCulture)},$,$,$,$);")
                 Dim tieEntityId As Integer = entityId
                 entityId += 1
 
@@ -342,7 +359,7 @@ Partial Module MOD_BIM_JSON_Export
             Dim propertyList As New List(Of Integer)
 
             ' Nominal diameter
-            stepContent.AppendLine($"#{entityId}= IFCPROPERTYSINGLEVALUE('NominalDiameter',$,IFCREAL({tieRebar.D}),$);")
+            stepContent.AppendLine($"#{entityId}= IFCPROPERTYSINGLEVALUE('NominalDiameter',$,IFCREAL({tieRebar.D.ToString("F6", CultureInfo.InvariantCulture)}),$);")
             propertyList.Add(entityId)
             entityId += 1
 
@@ -716,7 +733,7 @@ Partial Module MOD_BIM_JSON_Export
                 ' Create individual IFC Pile entity representing this sheet pile
                 Dim pileGuid As String = GenerateIFCGUID()
                 Dim pileDescription As String = $"Steel Sheet Pile - {If(isAlternate, "Female", "Male")} Joint - {wallSection.Name}"
-                output.AppendLine($"#{entityId}= IFCPILE('{pileGuid}',#4,'{itemName}','{pileDescription}',$,#{itemPlacementId},#{pileProductShapeId},$,.DRIVEN.,.USERDEFINED.,'SHEET_PILE');")
+                output.AppendLine($"#{entityId}= IFCPILE('{pileGuid}',#4,'{itemName.Replace("'", "''")}','{pileDescription.Replace("'", "''")}',$,#{itemPlacementId},#{pileProductShapeId},$,.DRIVEN.,.USERDEFINED.,'SHEET_PILE');")
                 Dim pileInstanceId As Integer = entityId
                 entityId += 1
 
