@@ -24,21 +24,21 @@ Partial Module MOD_BIM_JSON_Export
             entityId += 1
 
             ' F3 writes three decimals, so 1.5 becomes 1.500.
-            propertiesContent.AppendLine($"#{entityId}= IFCPROPERTYSINGLEVALUE('PanelLength',$,IFCREAL({panelLength.ToString("F3")}),$);")
+            propertiesContent.AppendLine($"#{entityId}= IFCPROPERTYSINGLEVALUE('PanelLength',$,IFCREAL({panelLength.ToString("F3", System.Globalization.CultureInfo.InvariantCulture)}),$);")
             propertyIds.Add(entityId)
             entityId += 1
 
-            propertiesContent.AppendLine($"#{entityId}= IFCPROPERTYSINGLEVALUE('PanelThickness',$,IFCREAL({panelThickness.ToString("F3")}),$);")
+            propertiesContent.AppendLine($"#{entityId}= IFCPROPERTYSINGLEVALUE('PanelThickness',$,IFCREAL({panelThickness.ToString("F3", System.Globalization.CultureInfo.InvariantCulture)}),$);")
             propertyIds.Add(entityId)
             entityId += 1
 
-            propertiesContent.AppendLine($"#{entityId}= IFCPROPERTYSINGLEVALUE('PanelHeight',$,IFCREAL({panelHeight.ToString("F3")}),$);")
+            propertiesContent.AppendLine($"#{entityId}= IFCPROPERTYSINGLEVALUE('PanelHeight',$,IFCREAL({panelHeight.ToString("F3", System.Globalization.CultureInfo.InvariantCulture)}),$);")
             propertyIds.Add(entityId)
             entityId += 1
 
             ' Volume is the product of the three dimensions passed in. For example, 2.0 x 0.1 x
             ' 3.0 gives 0.600.
-            propertiesContent.AppendLine($"#{entityId}= IFCPROPERTYSINGLEVALUE('PanelVolume',$,IFCREAL({(panelLength * panelThickness * panelHeight).ToString("F3")}),$);") ' Calculate volume
+            propertiesContent.AppendLine($"#{entityId}= IFCPROPERTYSINGLEVALUE('PanelVolume',$,IFCREAL({(panelLength * panelThickness * panelHeight).ToString("F3", System.Globalization.CultureInfo.InvariantCulture)}),$);") ' Calculate volume
             propertyIds.Add(entityId)
             entityId += 1
 
@@ -51,7 +51,7 @@ Partial Module MOD_BIM_JSON_Export
             propertyIds.Add(entityId)
             entityId += 1
 
-            propertiesContent.AppendLine($"#{entityId}= IFCPROPERTYSINGLEVALUE('WallSectionName',$,IFCTEXT('{wallSection.Name}'),$);")
+            propertiesContent.AppendLine($"#{entityId}= IFCPROPERTYSINGLEVALUE('WallSectionName',$,IFCTEXT('{wallSection.Name?.Replace("'", "''")}'),$);")
             propertyIds.Add(entityId)
             entityId += 1
 
