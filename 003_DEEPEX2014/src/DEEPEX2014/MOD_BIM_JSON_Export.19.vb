@@ -434,7 +434,7 @@ Partial Module MOD_BIM_JSON_Export
                 ' from the first block.
                 Dim assemblyItemPlacement = If(isSpWall, SteelBeamSptcInstanceId, TimberSheetInstanceId)
                 ' Use standard aggregation assembly instead of ELEMENTASSEMBLY
-                sb.AppendLine($"#{entityId}= IFCELEMENTASSEMBLY('{assemblyGuid}',#4,'{assemblyName}','{assemblyDescription}',$,#{assemblyItemPlacement},$,$,.NOTDEFINED.);") : Dim wallAssemblyId As Integer = entityId : entityId += 1
+                sb.AppendLine($"#{entityId}= IFCELEMENTASSEMBLY('{assemblyGuid}',#4,'{assemblyName}','{assemblyDescription}',$,#{assemblyItemPlacement},$,$,.NOTDEFINED.,.NOTDEFINED.);") : Dim wallAssemblyId As Integer = entityId : entityId += 1
                 Dim combinedContent = String.Join(",", _pb_steel_beams.Select(Function(id) $"#{id}"))
                 ' The aggregation names the assembly as the whole and every collected id as its
                 ' parts, in the order they were added.
