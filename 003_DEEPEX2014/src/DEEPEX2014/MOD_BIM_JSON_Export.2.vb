@@ -1,5 +1,6 @@
 Imports System.Text
 Imports System.Math
+Imports System.Globalization
 Imports ClipperLib
 Imports System.Text.Json
 Imports NetTopologySuite.Mathematics
@@ -214,7 +215,7 @@ Partial Module MOD_BIM_JSON_Export
                             adjustedY = rotatedY
                         End If
 
-                        result.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({adjustedX},{adjustedY},{adjustedZ}));")
+                        result.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({adjustedX.ToString(CultureInfo.InvariantCulture)},{adjustedY.ToString(CultureInfo.InvariantCulture)},{adjustedZ.ToString(CultureInfo.InvariantCulture)}));")
                         perimeterPointIds.Add($"#{entityId}")
                         entityId += 1
                     End If
@@ -274,7 +275,7 @@ Partial Module MOD_BIM_JSON_Export
             Dim fullAddress As String = $"{m.Street}, {m.City}, {m.State} {m.zipCode}, {m.Country}".Trim(" ,".ToCharArray())
             Dim siteAddrID As String = "$"
             If Not String.IsNullOrEmpty(fullAddress) AndAlso fullAddress <> "," Then
-                result.AppendLine($"#{entityId}= IFCPOSTALADDRESS(.SITE.,'{m.Street}','{m.zipCode}','{m.City}','{m.State}','{m.Country}');")
+                result.AppendLine($"#{entityId}= IFCPOSTALADDRESS(.SITE.,'{m.Street?.Replace("'", "''")}','{m.zipCode?.Replace("'", "''")}','{m.City?.Replace("'", "''")}','{m.State?.Replace("'", "''")}','{m.Country?.Replace("'", "''")}');")
                 siteAddrID = $"#{entityId}"
                 entityId += 1
             End If
@@ -287,11 +288,11 @@ Partial Module MOD_BIM_JSON_Export
 
             ' IFCSITE - following the example format
             ' Site with reference point coordinates for global positioning
-            result.AppendLine($"#{entityId}= IFCSITE('{GenerateIFCGUID()}',#{entityId + 1}(),'{siteAddress}','DeepEX Project Site',$,#{sitePlacementId},{sitePdsRef},$,.ELEMENT.,({refLat},{refLon}),{refGnd},$,{siteAddrID});")
+            result.AppendLine($"#{entityId}= IFCSITE('{GenerateIFCGUID()}',#{entityId + 1},'{siteAddress.Replace("'", "''")}','DeepEX Project Site',$,#{sitePlacementId},{sitePdsRef},$,.ELEMENT.,({refLat},{refLon}),{refGnd},$,{siteAddrID});")
             entityId += 1
 
             ' Owner History for site (needed by many IFC objects)
-            result.AppendLine($"#{entityId}= IFCOWNERHISTORY(#{entityId + 1},#{entityId + 2},$,.ADDED.,$,$,$,{DateTimeOffset.Now.ToUnixTimeSeconds()});")
+            result.AppendLine($"#{entityId}= IFCOWNERHISTORY(#{entityId + 1},#{entityId + 4},$,.ADDED.,$,$,$,{DateTimeOffset.Now.ToUnixTimeSeconds()});")
             entityId += 1
 
             ' Add organization and person references
@@ -302,6 +303,10 @@ Partial Module MOD_BIM_JSON_Export
             entityId += 1
 
             result.AppendLine($"#{entityId}= IFCORGANIZATION($,'Example Engineering Inc',$,$,$);")
+            entityId += 1
+
+            result.AppendLine($"#{entityId}= IFCAPPLICATION(#{entityId - 1},'{Application.ProductVersion}','DeepEX','DeepEX');")
+            entityId += 1
 
             Return result.ToString()
         End Function
@@ -402,7 +407,7 @@ Partial Module MOD_BIM_JSON_Export
 
             ' Create Standard Material entity
             ' Format: IFCMATERIAL(name, description, category)
-            result.AppendLine($"#{entityId}= IFCMATERIAL('{material.Name}','{materialCategory}','');")
+            result.AppendLine($"#{entityId}= IFCMATERIAL('{material.Name?.Replace("'", "''")}','{materialCategory}','');")
 
             'Add to associations
             Dim materialId As Integer = entityId
