@@ -24,6 +24,7 @@ Imports ZedGraph
 Imports System.Net.Http
 Imports System.Text.Json.Serialization
 Imports System.Net.Mail
+Imports System.Globalization
 
 Namespace DEEPEX2014
 Partial Module MOD_BIM_JSON_Export
@@ -404,7 +405,7 @@ Partial Module MOD_BIM_JSON_Export
 
             ' Is Prestressed
             content.AppendLine(String.Format("#{0}= IFCPROPERTYSINGLEVALUE('IsPrestressed',$,IFCBOOLEAN({1}),$);",
-                                            entityId, anchor.IsPrestressed.ToString().ToUpper()))
+                                            entityId, If(anchor.IsPrestressed, ".T.", ".F.")))
             ' Properties are collected in write order. The set has 7 entries at minimum, 8 when
             ' prestressed, and 10 for a prestressed tendon with strand count and diameter.
             propIds.Add(entityId)
@@ -415,20 +416,20 @@ Partial Module MOD_BIM_JSON_Export
                 ' PrestressForce appears only for prestressed anchors, so readers must not assume
                 ' it is present.
                 content.AppendLine(String.Format("#{0}= IFCPROPERTYSINGLEVALUE('PrestressForce',$,IFCREAL({1}),$);",
-                                                entityId, anchor.Prestress.ToString("F2")))
+                                                entityId, anchor.Prestress.ToString("F2", CultureInfo.InvariantCulture)))
                 propIds.Add(entityId)
                 entityId += 1
             End If
 
             ' Maximum Force
             content.AppendLine(String.Format("#{0}= IFCPROPERTYSINGLEVALUE('MaximumForce',$,IFCREAL({1}),$);",
-                                            entityId, tieback.Fmax.ToString("F2")))
+                                            entityId, tieback.Fmax.ToString("F2", CultureInfo.InvariantCulture)))
             propIds.Add(entityId)
             entityId += 1
 
             ' Allowable Force
             content.AppendLine(String.Format("#{0}= IFCPROPERTYSINGLEVALUE('AllowableForce',$,IFCREAL({1}),$);",
-                                            entityId, tieback.Fall.ToString("F2")))
+                                            entityId, tieback.Fall.ToString("F2", CultureInfo.InvariantCulture)))
             propIds.Add(entityId)
             entityId += 1
 
@@ -450,26 +451,26 @@ Partial Module MOD_BIM_JSON_Export
 
                 ' Strand Diameter
                 content.AppendLine(String.Format("#{0}= IFCPROPERTYSINGLEVALUE('StrandDiameter',$,IFCREAL({1}),$);",
-                                                entityId, tieback.Dstrand.ToString("F4")))
+                                                entityId, tieback.Dstrand.ToString("F4", CultureInfo.InvariantCulture)))
                 propIds.Add(entityId)
                 entityId += 1
             End If
 
             ' Fixed Body Diameter
             content.AppendLine(String.Format("#{0}= IFCPROPERTYSINGLEVALUE('FixedBodyDiameter',$,IFCREAL({1}),$);",
-                                            entityId, tieback.Dfix.ToString("F4")))
+                                            entityId, tieback.Dfix.ToString("F4", CultureInfo.InvariantCulture)))
             propIds.Add(entityId)
             entityId += 1
 
             ' Free Length
             content.AppendLine(String.Format("#{0}= IFCPROPERTYSINGLEVALUE('FreeLength',$,IFCREAL({1}),$);",
-                                            entityId, anchor.Lfree.ToString("F2")))
+                                            entityId, anchor.Lfree.ToString("F2", CultureInfo.InvariantCulture)))
             propIds.Add(entityId)
             entityId += 1
 
             ' Fixed Length
             content.AppendLine(String.Format("#{0}= IFCPROPERTYSINGLEVALUE('FixedLength',$,IFCREAL({1}),$);",
-                                            entityId, anchor.Lfix.ToString("F2")))
+                                            entityId, anchor.Lfix.ToString("F2", CultureInfo.InvariantCulture)))
             propIds.Add(entityId)
             entityId += 1
 
@@ -502,7 +503,7 @@ Partial Module MOD_BIM_JSON_Export
                                                      startX As Double, startY As Double, startZ As Double) As Integer
             ' Create placement for assembly (at start point)
             content.AppendLine(String.Format("#{0}= IFCCARTESIANPOINT(({1},{2},{3}));",
-                                            entityId, startX.ToString("F6"), startY.ToString("F6"), startZ.ToString("F6")))
+                                            entityId, startX.ToString("F6", CultureInfo.InvariantCulture), startY.ToString("F6", CultureInfo.InvariantCulture), startZ.ToString("F6", CultureInfo.InvariantCulture)))
             ' Each placement line references the id of the one before it, so this point, the axis
             ' placement and the local placement must be written in this order.
             Dim assemblyLocationId As Integer = entityId
@@ -527,7 +528,7 @@ Partial Module MOD_BIM_JSON_Export
             Dim assemblyGuid = GenerateIFCGUID()
             ' The assembly name is the anchor name plus "_Assembly", for example W06-001 becomes
             ' W06-001_Assembly.
-            content.AppendLine(String.Format("#{0}= IFCELEMENTASSEMBLY('{1}',#4,'{2}_Assembly','DeepEX Anchor Assembly',$,#{3},$,$,.NOTDEFINED.);",
+            content.AppendLine(String.Format("#{0}= IFCELEMENTASSEMBLY('{1}',#4,'{2}_Assembly','DeepEX Anchor Assembly',$,#{3},$,$,$,.NOTDEFINED.);",
                                         entityId, assemblyGuid, anchor.Name, assemblyPlacementId))
 
             Dim assemblyId As Integer = entityId
