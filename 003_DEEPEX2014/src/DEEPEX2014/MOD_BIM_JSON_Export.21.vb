@@ -1,4 +1,5 @@
 Imports System.Text
+Imports System.Globalization
 
 Namespace DEEPEX2014
 Partial Module MOD_BIM_JSON_Export
@@ -30,7 +31,7 @@ Partial Module MOD_BIM_JSON_Export
             Dim placementZ As Double = startZ
 
             ' Create Cartesian Point for grouted body placement
-            content.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({placementX.ToString("F6")},{placementY.ToString("F6")},{placementZ.ToString("F6")}));")
+            content.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({placementX.ToString("F6", CultureInfo.InvariantCulture)},{placementY.ToString("F6", CultureInfo.InvariantCulture)},{placementZ.ToString("F6", CultureInfo.InvariantCulture)}));")
             Dim groutedBodyPointId As Integer = entityId
             entityId += 1
 
@@ -52,7 +53,7 @@ Partial Module MOD_BIM_JSON_Export
             entityId += 1
 
             ' Create IFCBEAM for grouted body
-            Dim groutedBodyName As String = $"{anchor.Name}_GroutedBody"
+            Dim groutedBodyName As String = $"{anchor.Name}_GroutedBody".Replace("'", "''")
             Dim groutedBodyDesc As String = "Ground anchor grouted/fixed section"
 
             ' The owner history is fixed to #4. The entity is typed USERDEFINED with object type
@@ -132,7 +133,7 @@ Partial Module MOD_BIM_JSON_Export
                                                    localEndX, localEndY, localEndZ, diameter)
 
                 ' Create placement point
-                content.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({startX.ToString("F6")},{startY.ToString("F6")},{startZ.ToString("F6")}));")
+                content.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({startX.ToString("F6", CultureInfo.InvariantCulture)},{startY.ToString("F6", CultureInfo.InvariantCulture)},{startZ.ToString("F6", CultureInfo.InvariantCulture)}));")
                 Dim anchorPointId As Integer = entityId
                 entityId += 1
                 content.AppendLine($"#{entityId}= IFCAXIS2PLACEMENT3D(#{anchorPointId},$,$);")
@@ -170,7 +171,7 @@ Partial Module MOD_BIM_JSON_Export
             Dim prestressIndicator As String = If(anchor.IsPrestressed, "_PRESTRESSED", "_PASSIVE")
             ' This gives names such as "A1_STRAND_PRESTRESSED" or "A1_REBAR_PASSIVE", from
             ' anchorType and IsPrestressed.
-            Dim anchorName As String = $"{anchor.Name}_{anchorType}{prestressIndicator}"
+            Dim anchorName As String = $"{anchor.Name}_{anchorType}{prestressIndicator}".Replace("'", "''")
             Dim prestressDesc As String = If(anchor.IsPrestressed, " (Prestressed)", " (Passive)")
             Dim anchorDesc As String = $"Ground anchor - {anchorType} type{prestressDesc}"
 
@@ -225,7 +226,7 @@ Partial Module MOD_BIM_JSON_Export
             ' Only radii under 0.001 are replaced, so a zero or missing diameter becomes a 0.02
             ' profile. Radii from 0.001 up pass unchanged and can still be below 0.01.
             If radius < 0.001 Then radius = 0.01 ' Minimum 1cm radius
-            content.AppendLine($"#{entityId}= IFCCIRCLEPROFILEDEF(.AREA.,'AnchorProfile',#{profileAxisId},{radius.ToString("F6")});")
+            content.AppendLine($"#{entityId}= IFCCIRCLEPROFILEDEF(.AREA.,'AnchorProfile',#{profileAxisId},{radius.ToString("F6", CultureInfo.InvariantCulture)});")
             Dim profileId As Integer = entityId
             entityId += 1
 
@@ -238,13 +239,13 @@ Partial Module MOD_BIM_JSON_Export
             entityId += 1
 
             ' Create direction vector
-            content.AppendLine($"#{entityId}= IFCDIRECTION(({dirX.ToString("F8")},{dirY.ToString("F8")},{dirZ.ToString("F8")}));")
+            content.AppendLine($"#{entityId}= IFCDIRECTION(({dirX.ToString("F8", CultureInfo.InvariantCulture)},{dirY.ToString("F8", CultureInfo.InvariantCulture)},{dirZ.ToString("F8", CultureInfo.InvariantCulture)}));")
             Dim directionId As Integer = entityId
             entityId += 1
 
             ' Create extruded area solid
             ' The direction vector defines the orientation, the length the depth
-            content.AppendLine($"#{entityId}= IFCEXTRUDEDAREASOLID(#{profileId},#{geomAxisId},#{directionId},{length.ToString("F6")});")
+            content.AppendLine($"#{entityId}= IFCEXTRUDEDAREASOLID(#{profileId},#{geomAxisId},#{directionId},{length.ToString("F6", CultureInfo.InvariantCulture)});")
             ' The extrusion direction is read in the default axes of the geometry placement above,
             ' so it is expressed in the coordinates of the anchor's local placement.
             Dim extrudedId As Integer = entityId
@@ -307,7 +308,7 @@ Partial Module MOD_BIM_JSON_Export
                     Dim materialName As String = If(matIndex >= 0 AndAlso P3.RebarSteel IsNot Nothing AndAlso matIndex < P3.RebarSteel.Length, P3.RebarSteel(matIndex).Name, "RebarSteel")
 
                     ' IfcRelAssociatesMaterial for rebar/steel
-                    content.AppendLine($"#{globalEntityId}= IFCRELASSOCIATESMATERIAL('{GenerateIFCGUID()}',#4,'Anchor Rebar Material Association','{materialName} rebar steel for anchors',({refList}),#{materialAssoc.MaterialId});")
+                    content.AppendLine($"#{globalEntityId}= IFCRELASSOCIATESMATERIAL('{GenerateIFCGUID()}',#4,'Anchor Rebar Material Association','{materialName?.Replace("'", "''")} rebar steel for anchors',({refList}),#{materialAssoc.MaterialId});")
                     ' Each material written takes two ids, one for the material link and one for
                     ' the properties link.
                     globalEntityId += 1
@@ -344,7 +345,7 @@ Partial Module MOD_BIM_JSON_Export
                     Dim materialName As String = If(matIndex >= 0 AndAlso P3.Concrete IsNot Nothing AndAlso matIndex < P3.Concrete.Length, P3.Concrete(matIndex).Name, "Concrete")
 
                     ' IfcRelAssociatesMaterial for concrete/grout
-                    content.AppendLine($"#{globalEntityId}= IFCRELASSOCIATESMATERIAL('{GenerateIFCGUID()}',#4,'Anchor Concrete Material Association','{materialName} concrete/grout for anchors',({refList}),#{materialAssoc.MaterialId});")
+                    content.AppendLine($"#{globalEntityId}= IFCRELASSOCIATESMATERIAL('{GenerateIFCGUID()}',#4,'Anchor Concrete Material Association','{materialName?.Replace("'", "''")} concrete/grout for anchors',({refList}),#{materialAssoc.MaterialId});")
                     globalEntityId += 1
 
                     ' IfcRelDefinesByProperties for concrete
