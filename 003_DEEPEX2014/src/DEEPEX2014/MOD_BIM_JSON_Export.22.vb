@@ -1,4 +1,5 @@
 Imports System.Text
+Imports System.Globalization
 Imports DEEPEX2014.MOD_Slabs3D
 Imports Networker
 
@@ -72,7 +73,7 @@ Partial Module MOD_BIM_JSON_Export
             Dim pointIds As New List(Of Integer)
 
             For Each node In perimeterNodes
-                result.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({(node.X * convL).ToString("F6")},{(node.Y * convL).ToString("F6")}));")
+                result.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({(node.X * convL).ToString("F6", CultureInfo.InvariantCulture)},{(node.Y * convL).ToString("F6", CultureInfo.InvariantCulture)}));")
                 pointIds.Add(entityId)
                 entityId += 1
             Next
@@ -87,12 +88,12 @@ Partial Module MOD_BIM_JSON_Export
             entityId += 1
 
             ' Create arbitrary closed profile from the footprint boundary
-            result.AppendLine($"#{entityId}= IFCARBITRARYCLOSEDPROFILEDEF(.AREA.,'{slab3D.Name}_Profile',#{polylineId});")
+            result.AppendLine($"#{entityId}= IFCARBITRARYCLOSEDPROFILEDEF(.AREA.,'{slab3D.Name?.Replace("'", "''")}_Profile',#{polylineId});")
             Dim profileId As Integer = entityId
             entityId += 1
 
             ' Create placement at bottom elevation of slab
-            result.AppendLine($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,{slabBottomElevation.ToString("F6")}));") ' Bottom of slab
+            result.AppendLine($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,{slabBottomElevation.ToString("F6", CultureInfo.InvariantCulture)}));") ' Bottom of slab
             Dim placementPointId As Integer = entityId
             entityId += 1
 
@@ -107,7 +108,7 @@ Partial Module MOD_BIM_JSON_Export
             entityId += 1
 
             ' Create extruded solid
-            result.AppendLine($"#{entityId}= IFCEXTRUDEDAREASOLID(#{profileId},#{placementId},#{directionId},{slabThickness.ToString("F6")});")
+            result.AppendLine($"#{entityId}= IFCEXTRUDEDAREASOLID(#{profileId},#{placementId},#{directionId},{slabThickness.ToString("F6", CultureInfo.InvariantCulture)});")
             Dim solidId As Integer = entityId
             entityId += 1
 
@@ -142,7 +143,7 @@ Partial Module MOD_BIM_JSON_Export
             Dim slabName As String = If(String.IsNullOrEmpty(slab3D.Name), $"Slab_{slabIndex}", slab3D.Name)
             Dim slabDescription As String = $"DeepEX 3D Slab - {section.Name}"
 
-            result.AppendLine($"#{entityId}= IFCSLAB('{slabGuid}',#4,'{slabName}','{slabDescription}',$,#{slabPlacementId},#{productShapeId},$,.FLOOR.);")
+            result.AppendLine($"#{entityId}= IFCSLAB('{slabGuid}',#4,'{slabName.Replace("'", "''")}','{slabDescription.Replace("'", "''")}',$,#{slabPlacementId},#{productShapeId},$,.FLOOR.);")
             slabId = entityId
             entityId += 1
             'Store stage assignments for this slab
@@ -170,7 +171,7 @@ Partial Module MOD_BIM_JSON_Export
             Dim propertyIds As New List(Of Integer)
 
             ' Reinforcement indicator
-            result.AppendLine($"#{entityId}= IFCPROPERTYSINGLEVALUE('ReinforcementIsDefined',$,IFCBOOLEAN({slabSection.ReinforcementIsDefined.ToString().ToUpper()}),$);")
+            result.AppendLine($"#{entityId}= IFCPROPERTYSINGLEVALUE('ReinforcementIsDefined',$,IFCBOOLEAN({If(slabSection.ReinforcementIsDefined, ".T.", ".F.")}),$);")
             propertyIds.Add(entityId)
             entityId += 1
 
@@ -290,7 +291,7 @@ Partial Module MOD_BIM_JSON_Export
                     Dim cutPointIds As New List(Of Integer)
 
                     For Each node In cut.outer.PER.PT
-                        output.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({(node.X * convL).ToString("F6")},{(node.Y * convL).ToString("F6")}));")
+                        output.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({(node.X * convL).ToString("F6", CultureInfo.InvariantCulture)},{(node.Y * convL).ToString("F6", CultureInfo.InvariantCulture)}));")
                         cutPointIds.Add(entityId)
                         entityId += 1
                     Next
@@ -314,7 +315,7 @@ Partial Module MOD_BIM_JSON_Export
                     Dim cutHeight As Double = slabThickness + 0.2 ' Extend beyond slab thickness
                     Dim cutBottomElevation As Double = bottomElevation - 0.1 ' Start below slab bottom
 
-                    output.AppendLine($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,{cutBottomElevation.ToString("F6")}));") ' Bottom of cut
+                    output.AppendLine($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,{cutBottomElevation.ToString("F6", CultureInfo.InvariantCulture)}));") ' Bottom of cut
                     Dim cutPlacementPointId As Integer = entityId
                     entityId += 1
 
@@ -327,7 +328,7 @@ Partial Module MOD_BIM_JSON_Export
                     entityId += 1
 
                     ' Create extruded solid for cut
-                    output.AppendLine($"#{entityId}= IFCEXTRUDEDAREASOLID(#{cutProfileId},#{cutPlacementId},#{cutDirectionId},{cutHeight.ToString("F6")});")
+                    output.AppendLine($"#{entityId}= IFCEXTRUDEDAREASOLID(#{cutProfileId},#{cutPlacementId},#{cutDirectionId},{cutHeight.ToString("F6", CultureInfo.InvariantCulture)});")
                     Dim cutSolidId As Integer = entityId
                     entityId += 1
 
@@ -577,7 +578,8 @@ Partial Module MOD_BIM_JSON_Export
             Dim workScheduleGuid As String = GenerateIFCGUID()
 
             ' Create IFCWORKSCHEDULE
-            output.AppendLine($"#{entityId}= IFCWORKSCHEDULE('{workScheduleGuid}',#4,'DeepEX Construction Schedule','Construction staging schedule for DeepEX project',$,$,$,$,$,.NOTDEFINED.,$);")
+            Dim creationDate As String = DateTime.Now.ToString("yyyy-MM-ddTHH:mm:ss", CultureInfo.InvariantCulture)
+            output.AppendLine($"#{entityId}= IFCWORKSCHEDULE('{workScheduleGuid}',#4,'DeepEX Construction Schedule','Construction staging schedule for DeepEX project',$,$,'{creationDate}',$,$,$,$,'{creationDate}',$,.NOTDEFINED.);")
 
             Dim workScheduleId As Integer = entityId
             entityId += 1
@@ -654,7 +656,7 @@ Partial Module MOD_BIM_JSON_Export
 
                 Dim sequenceGuid As String = GenerateIFCGUID()
 
-                output.AppendLine($"#{entityId}= IFCRELSEQUENCE('{sequenceGuid}',#4,'Stage Sequence',$,#{stageTaskIds(currentStage)},#{stageTaskIds(nextStage)},$,$,.FINISH_START.,$);")
+                output.AppendLine($"#{entityId}= IFCRELSEQUENCE('{sequenceGuid}',#4,'Stage Sequence',$,#{stageTaskIds(currentStage)},#{stageTaskIds(nextStage)},$,.FINISH_START.,$);")
                 entityId += 1
             Next
 
