@@ -10,6 +10,7 @@ Imports MOD_Surfaces3D
 Imports netDxf.Blocks
 Imports System
 Imports System.Collections.Generic
+Imports System.Globalization
 Imports System.Linq
 Imports System.Text
 
@@ -207,7 +208,7 @@ Partial Module MOD_BIM_JSON_Export
                 pointRefs.Add($"#{globalEntityId}")
                 ' Perimeter nodes are in project units, so convL is applied here. Points are 2D
                 ' because the profile lies in the placement's XY plane.
-                ifcContent.AppendLine($"#{globalEntityId}= IFCCARTESIANPOINT(({perimeterNode.X * convL:F6},{perimeterNode.Y * convL:F6}));")
+                ifcContent.AppendLine($"#{globalEntityId}= IFCCARTESIANPOINT(({(perimeterNode.X * convL).ToString("F6", CultureInfo.InvariantCulture)},{(perimeterNode.Y * convL).ToString("F6", CultureInfo.InvariantCulture)}));")
                 globalEntityId += 1
             Next
 
@@ -221,14 +222,14 @@ Partial Module MOD_BIM_JSON_Export
             Dim closeProfileDefId As Integer = globalEntityId : globalEntityId += 1
 
             ' Step 2: Create extruded area solid
-            Dim extrusionDepth As Double = elevation - Project3D.DesignSections(0).ProjectInfo.Bottom
+            Dim extrusionDepth As Double = elevation - Project3D.DesignSections(0).ProjectInfo.Bottom * convL
             ' The solid spans from Bottom up to elevation. For elevation 100 and Bottom 80, the
             ' origin is at z 80 and the depth is 20. IFC needs a positive depth, so elevation must
             ' be above Bottom.
-            Dim localOriginZ As Double = Project3D.DesignSections(0).ProjectInfo.Bottom
+            Dim localOriginZ As Double = Project3D.DesignSections(0).ProjectInfo.Bottom * convL
 
             ' Create extrusion coordinate system
-            ifcContent.AppendLine($"#{globalEntityId}= IFCCARTESIANPOINT((0.0,0.0,{localOriginZ:F6}));")
+            ifcContent.AppendLine($"#{globalEntityId}= IFCCARTESIANPOINT((0.0,0.0,{localOriginZ.ToString("F6", CultureInfo.InvariantCulture)}));")
             Dim extrusionOriginId As Integer = globalEntityId : globalEntityId += 1
 
             ifcContent.AppendLine($"#{globalEntityId}= IFCDIRECTION((0.0,0.0,1.0));")
@@ -240,7 +241,7 @@ Partial Module MOD_BIM_JSON_Export
             Dim extrudedAxisPlacementId As Integer = globalEntityId : globalEntityId += 1
 
             ' Create extruded area solid
-            ifcContent.AppendLine($"#{globalEntityId}= IFCEXTRUDEDAREASOLID(#{closeProfileDefId},#{extrudedAxisPlacementId},#{extrusionDirectionId},{extrusionDepth:F6});")
+            ifcContent.AppendLine($"#{globalEntityId}= IFCEXTRUDEDAREASOLID(#{closeProfileDefId},#{extrudedAxisPlacementId},#{extrusionDirectionId},{extrusionDepth.ToString("F6", CultureInfo.InvariantCulture)});")
             Dim extrudedSolidId As Integer = globalEntityId : globalEntityId += 1
 
             Return extrudedSolidId
@@ -274,7 +275,7 @@ Partial Module MOD_BIM_JSON_Export
                     ' Create excavation perimeter points
                     Dim perimeterPointIds As New List(Of Integer)
                     For Each node As NODE In excavation.PerimeterNodes
-                        output.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({(node.X * convL).ToString("F6")},{(node.Y * convL).ToString("F6")}));")
+                        output.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({(node.X * convL).ToString("F6", CultureInfo.InvariantCulture)},{(node.Y * convL).ToString("F6", CultureInfo.InvariantCulture)}));")
                         perimeterPointIds.Add(entityId)
                         entityId += 1
                     Next
@@ -301,7 +302,7 @@ Partial Module MOD_BIM_JSON_Export
                     ' 100.0 and excavation 92.0, the bottom is at 91.9 and the height is 8.2, so
                     ' the top is at 100.1.
                     Dim structuralRelocatedBottom As Double = excavation.ExcavationElevation - 0.1
-                    output.AppendLine($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,{structuralRelocatedBottom.ToString("F6")}));")
+                    output.AppendLine($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,{structuralRelocatedBottom.ToString("F6", CultureInfo.InvariantCulture)}));")
                     Dim extrusionOriginId As Integer = entityId
                     entityId += 1
 
@@ -314,7 +315,7 @@ Partial Module MOD_BIM_JSON_Export
                     entityId += 1
 
                     ' Create excavation void solid
-                    output.AppendLine($"#{entityId}= IFCEXTRUDEDAREASOLID(#{profileDefId},#{placementId},#{extrusionDirectionId},{extrusionHeight.ToString("F6")});")
+                    output.AppendLine($"#{entityId}= IFCEXTRUDEDAREASOLID(#{profileDefId},#{placementId},#{extrusionDirectionId},{extrusionHeight.ToString("F6", CultureInfo.InvariantCulture)});")
                     Dim excavationVoidSolidId As Integer = entityId
                     entityId += 1
 
@@ -482,7 +483,7 @@ Partial Module MOD_BIM_JSON_Export
             For pointIndex As Integer = 0 To pointCount - 1
                 Dim perimeterNode As NODE = perimeterNodes(pointIndex)
                 pointRefs.Add($"#{globalEntityId}")
-                ifcContent.AppendLine($"#{globalEntityId}= IFCCARTESIANPOINT(({perimeterNode.X * convL:F6},{perimeterNode.Y * convL:F6}));")
+                ifcContent.AppendLine($"#{globalEntityId}= IFCCARTESIANPOINT(({(perimeterNode.X * convL).ToString("F6", CultureInfo.InvariantCulture)},{(perimeterNode.Y * convL).ToString("F6", CultureInfo.InvariantCulture)}));")
                 globalEntityId += 1
             Next
 
@@ -496,11 +497,11 @@ Partial Module MOD_BIM_JSON_Export
             Dim closeProfileDefId As Integer = globalEntityId : globalEntityId += 1
 
             ' Step 2: Create extruded area solid
-            Dim extrusionDepth As Double = elevation - Project3D.DesignSections(0).ProjectInfo.Bottom
-            Dim localOriginZ As Double = Project3D.DesignSections(0).ProjectInfo.Bottom
+            Dim extrusionDepth As Double = elevation - Project3D.DesignSections(0).ProjectInfo.Bottom * convL
+            Dim localOriginZ As Double = Project3D.DesignSections(0).ProjectInfo.Bottom * convL
 
             ' Create extrusion coordinate system
-            ifcContent.AppendLine($"#{globalEntityId}= IFCCARTESIANPOINT((0.0,0.0,{localOriginZ:F6}));")
+            ifcContent.AppendLine($"#{globalEntityId}= IFCCARTESIANPOINT((0.0,0.0,{localOriginZ.ToString("F6", CultureInfo.InvariantCulture)}));")
             Dim extrusionOriginId As Integer = globalEntityId : globalEntityId += 1
 
             ifcContent.AppendLine($"#{globalEntityId}= IFCDIRECTION((0.0,0.0,1.0));")
@@ -509,7 +510,7 @@ Partial Module MOD_BIM_JSON_Export
             ifcContent.AppendLine($"#{globalEntityId}= IFCAXIS2PLACEMENT3D(#{extrusionOriginId},#{extrusionDirectionId},#12);")
             Dim extrudedAxisPlacementId As Integer = globalEntityId : globalEntityId += 1
 
-            ifcContent.AppendLine($"#{globalEntityId}= IFCEXTRUDEDAREASOLID(#{closeProfileDefId},#{extrudedAxisPlacementId},#{extrusionDirectionId},{extrusionDepth:F6});")
+            ifcContent.AppendLine($"#{globalEntityId}= IFCEXTRUDEDAREASOLID(#{closeProfileDefId},#{extrudedAxisPlacementId},#{extrusionDirectionId},{extrusionDepth.ToString("F6", CultureInfo.InvariantCulture)});")
             ' This solid is wrapped below, so callers never see its id directly.
             Dim extrudedSolidId As Integer = globalEntityId : globalEntityId += 1
 
@@ -542,7 +543,7 @@ Partial Module MOD_BIM_JSON_Export
             ' Step 1: Create coordinate list for the vertices
             Dim coordListEntity As New List(Of String)
             For Each coordinate As NODE In coordinates
-                coordListEntity.Add($"({coordinate.X:F6},{coordinate.Y:F6},{coordinate.Z:F6})")
+                coordListEntity.Add($"({coordinate.X.ToString("F6", CultureInfo.InvariantCulture)},{coordinate.Y.ToString("F6", CultureInfo.InvariantCulture)},{coordinate.Z.ToString("F6", CultureInfo.InvariantCulture)})")
             Next
             ' The list order fixes each point's 1-based index, which the triangle strings refer
             ' to.
