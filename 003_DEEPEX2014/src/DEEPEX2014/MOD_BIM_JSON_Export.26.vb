@@ -35,7 +35,7 @@ Namespace DEEPEX2014
                     pointIds.Add($"#{globalEntityId}")
                     ' Points are 2D (X,Y) because the profile lies in the placement plane.
                     ' Coordinates are scaled by convL and written with six decimals.
-                    ifcContent.AppendLine($"#{globalEntityId}= IFCCARTESIANPOINT(({node.X * convL:F6},{node.Y * convL:F6}));")
+                    ifcContent.AppendLine(FormattableString.Invariant($"#{globalEntityId}= IFCCARTESIANPOINT(({node.X * convL:F6},{node.Y * convL:F6}));"))
                     globalEntityId += 1
                 Next
 
@@ -57,7 +57,7 @@ Namespace DEEPEX2014
                 Dim bottomElevation As Double = -25 * convL
                 Dim extrusionHeight As Double = 25 * convL
 
-                ifcContent.AppendLine($"#{globalEntityId}= IFCCARTESIANPOINT((0.0,0.0,{bottomElevation:F6}));")
+                ifcContent.AppendLine(FormattableString.Invariant($"#{globalEntityId}= IFCCARTESIANPOINT((0.0,0.0,{bottomElevation:F6}));"))
                 Dim basePointId As Integer = globalEntityId
                 globalEntityId += 1
 
@@ -73,7 +73,7 @@ Namespace DEEPEX2014
                 globalEntityId += 1
 
                 ' Create simple extruded solid
-                ifcContent.AppendLine($"#{globalEntityId}= IFCEXTRUDEDAREASOLID(#{profileId},#{coordSystemId},#{directionId},{extrusionHeight:F6});")
+                ifcContent.AppendLine(FormattableString.Invariant($"#{globalEntityId}= IFCEXTRUDEDAREASOLID(#{profileId},#{coordSystemId},#{directionId},{extrusionHeight:F6});"))
                 Dim groundSolidId As Integer = globalEntityId
                 globalEntityId += 1
 
@@ -247,7 +247,7 @@ Namespace DEEPEX2014
                 For Each node In perimeterNodes
                     pointIds.Add($"#{globalEntityId}")
 
-                    ifcContent.AppendLine($"#{globalEntityId}= IFCCARTESIANPOINT(({node.X * convL:F6},{node.Y * convL:F6}));")
+                    ifcContent.AppendLine(FormattableString.Invariant($"#{globalEntityId}= IFCCARTESIANPOINT(({node.X * convL:F6},{node.Y * convL:F6}));"))
 
                     globalEntityId += 1
                 Next
@@ -276,7 +276,7 @@ Namespace DEEPEX2014
                 Dim extrusionBaseElevation As Double = baseElevation - excavationElevation
 
                 ' PROGRESSIVE STAGE: Cut from 0 down to current excavation elevation (removes this layer only)
-                ifcContent.AppendLine($"#{globalEntityId}= IFCCARTESIANPOINT((0.0,0.0,{excavationElevation:F6}));")
+                ifcContent.AppendLine(FormattableString.Invariant($"#{globalEntityId}= IFCCARTESIANPOINT((0.0,0.0,{excavationElevation:F6}));"))
                 Dim basePointId As Integer = globalEntityId
                 globalEntityId += 1
 
@@ -289,7 +289,7 @@ Namespace DEEPEX2014
                 globalEntityId += 1
 
                 ' STEP 5: Create simple extruded area solid (no boolean operations)
-                ifcContent.AppendLine($"#{globalEntityId}= IFCEXTRUDEDAREASOLID(#{excavationSolid.ProfileId},#{coordSystemId},#{directionId},{extrusionBaseElevation:F6});")
+                ifcContent.AppendLine(FormattableString.Invariant($"#{globalEntityId}= IFCEXTRUDEDAREASOLID(#{excavationSolid.ProfileId},#{coordSystemId},#{directionId},{extrusionBaseElevation:F6});"))
                 ' Both ids point to the same extrusion. The clipping chain reads SolidId, and the
                 ' separate cut elements read ExtrudedSolidId.
                 excavationSolid.ExtrudedSolidId = globalEntityId
@@ -463,7 +463,7 @@ Namespace DEEPEX2014
                     ' clip nests on the previous one. Example: ground #50, stage 1 solid #70,
                     ' stage 2 solid #60 and counter 80 give #80 = (#50 minus #70) and #81 = (#80
                     ' minus #60), and #81 is returned.
-                    ifcContent.AppendLine($"#{globalEntityId}= IFCBOOLEANCLIPPINGRESULT(.DIFFERENCE.,#{currentResultSolidId},#{excSolid.SolidId});")
+                    ifcContent.AppendLine($"#{globalEntityId}= IFCBOOLEANRESULT(.DIFFERENCE.,#{currentResultSolidId},#{excSolid.SolidId});")
 
                     ' Update current result to be the result of this clipping operation
                     currentResultSolidId = globalEntityId
