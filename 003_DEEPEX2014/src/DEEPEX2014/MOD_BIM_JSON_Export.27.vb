@@ -1,4 +1,5 @@
 Imports System.Text
+Imports System.Globalization
 Imports System.Speech.Synthesis
 Imports DeepExLink
 
@@ -211,7 +212,7 @@ Partial Module MOD_BIM_JSON_Export
             For i As Integer = 0 To numNodes - 1
                 Dim node As NODE = perimeterNodes(i)
                 pointRefs.Add($"#{globalEntityId}")
-                output.AppendLine($"#{globalEntityId}= IFCCARTESIANPOINT(({node.X * convL:F6},{node.Y * convL:F6}));")
+                output.AppendLine($"#{globalEntityId}= IFCCARTESIANPOINT(({(node.X * convL).ToString("F6", CultureInfo.InvariantCulture)},{(node.Y * convL).ToString("F6", CultureInfo.InvariantCulture)}));")
                 globalEntityId += 1
             Next
 
@@ -235,7 +236,7 @@ Partial Module MOD_BIM_JSON_Export
             Dim heightToExcavation As Double = groundBasePosition - excavationElevation
 
             ' Position at the excavation elevation
-            output.AppendLine($"#{globalEntityId}= IFCCARTESIANPOINT((0.0,0.0,{excavationElevation:F6}));")
+            output.AppendLine($"#{globalEntityId}= IFCCARTESIANPOINT((0.0,0.0,{excavationElevation.ToString("F6", CultureInfo.InvariantCulture)}));")
             Dim originPointId As Integer = globalEntityId
             globalEntityId += 1
 
@@ -248,7 +249,7 @@ Partial Module MOD_BIM_JSON_Export
             globalEntityId += 1
 
             ' Create the extruded solid
-            output.AppendLine($"#{globalEntityId}= IFCEXTRUDEDAREASOLID(#{profileId},#{axisId},#{zDirectionId},{heightToExcavation:F6});")
+            output.AppendLine($"#{globalEntityId}= IFCEXTRUDEDAREASOLID(#{profileId},#{axisId},#{zDirectionId},{heightToExcavation.ToString("F6", CultureInfo.InvariantCulture)});")
             Dim extrudedSolidId As Integer = globalEntityId
             globalEntityId += 1
 
