@@ -1,3 +1,4 @@
+Imports System.Globalization
 Imports System.Text
 Imports System.Text.Json
 Imports Newtonsoft.Json
@@ -348,7 +349,7 @@ Partial Module MOD_BIM_JSON_Export
             ' one id, and entityId always ends one past the last entity written.
             For Each node As Node3D In localNodes
                 output.AppendLine(String.Format("#{0}= IFCCARTESIANPOINT(({1},{2}));",
-                    entityId, node.X.ToString("F6"), node.Z.ToString("F6")))
+                    entityId, node.X.ToString("F6", CultureInfo.InvariantCulture), node.Z.ToString("F6", CultureInfo.InvariantCulture)))
                 pointIds.Add(entityId)
                 entityId += 1
             Next
@@ -382,7 +383,7 @@ Partial Module MOD_BIM_JSON_Export
             ' 4. Create placement for extrusion - offset Y to shift lagging perpendicular to segment
             Dim SCY As Double = lagging.OffsetY
 
-            output.AppendLine(String.Format("#{0}= IFCCARTESIANPOINT((0.0,{1},0.0));", entityId, SCY.ToString("F6")))
+            output.AppendLine(String.Format("#{0}= IFCCARTESIANPOINT((0.0,{1},0.0));", entityId, SCY.ToString("F6", CultureInfo.InvariantCulture)))
             Dim placementPointId As Integer = entityId
             entityId += 1
 
@@ -412,7 +413,7 @@ Partial Module MOD_BIM_JSON_Export
 
             ' 6. Create IfcExtrudedAreaSolid
             output.AppendLine(String.Format("#{0}= IFCEXTRUDEDAREASOLID(#{1},#{2},#{3},{4});",
-                entityId, profileDefId, extrusionPlacementId, extrusionDirId, plateThickness.ToString("F6")))
+                entityId, profileDefId, extrusionPlacementId, extrusionDirId, plateThickness.ToString("F6", CultureInfo.InvariantCulture)))
             Dim solidId As Integer = entityId
             entityId += 1
 
@@ -628,7 +629,7 @@ Partial Module MOD_BIM_JSON_Export
             entityId += 1
 
             output.AppendLine(String.Format("#{0}= IFCPROPERTYSINGLEVALUE('Thickness',$,IFCREAL({1}),$);",
-                entityId, thickness.ToString("F6")))
+                entityId, thickness.ToString("F6", CultureInfo.InvariantCulture)))
             propertyIds.Add(entityId)
             entityId += 1
 
