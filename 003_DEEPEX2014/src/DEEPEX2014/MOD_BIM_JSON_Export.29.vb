@@ -4,6 +4,7 @@ Imports Newtonsoft.Json.Converters
 Imports Newtonsoft.Json.Serialization
 
 Imports System.Text
+Imports System.Globalization
 Imports netDxf.Tables
 
 Imports DEEPEX2014.MOD_Ralredor_Pile
@@ -276,10 +277,12 @@ Partial Module MOD_BIM_JSON_Export
             If stiffenerIds.Count > 0 Then
 
                 Dim stiffenerList As String = String.Join(",", stiffenerIds.Select(Function(id) $"#{id}"))
-                ' One relation links every exported plate on this waler to walerId. It is written
+                ' One relation per exported plate links that plate to walerId. They are written
                 ' only when at least one plate succeeded.
-                sb.AppendLine($"#{entityId}= IFCRELCONNECTSELEMENTS('{GenerateIFCGUID()}',#4,'Stiffener-Waler Connection','Stiffeners attached to waler',({stiffenerList}),#{walerId},$,$,$);")
-                entityId += 1
+                For Each connectedStiffenerId In stiffenerIds
+                    sb.AppendLine($"#{entityId}= IFCRELCONNECTSELEMENTS('{GenerateIFCGUID()}',#4,'Stiffener-Waler Connection','Stiffeners attached to waler',$,#{walerId},#{connectedStiffenerId});")
+                    entityId += 1
+                Next
 
                 ' CREATE STIFFENER MATERIAL ASSOCIATIONS
                 For Each stiffenerId In stiffenerIds
@@ -462,7 +465,7 @@ Partial Module MOD_BIM_JSON_Export
             sb.AppendLine($"#{entityId}= IFCAXIS2PLACEMENT2D(#{profileCenterId},$);")
             Dim profilePlacementId As Integer = entityId : entityId += 1
 
-            sb.AppendLine($"#{entityId}= IFCRECTANGLEPROFILEDEF(.AREA.,'{stiffener.Name}',#{profilePlacementId},{width.ToString("F6")},{height.ToString("F6")});")
+            sb.AppendLine($"#{entityId}= IFCRECTANGLEPROFILEDEF(.AREA.,'{If(stiffener.Name, "").Replace("'", "''")}',#{profilePlacementId},{width.ToString("F6")},{height.ToString("F6")});")
             Dim profileId As Integer = entityId : entityId += 1
 
             ' Calculate stiffener placement in global coordinates
@@ -510,15 +513,15 @@ Partial Module MOD_BIM_JSON_Export
 
 
             ' placing at the midpoint of the stiffener
-            sb.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({stiffenerMidX},{stiffenerMidY},{epsz}));") ' midpoint
+            sb.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({stiffenerMidX.ToString(CultureInfo.InvariantCulture)},{stiffenerMidY.ToString(CultureInfo.InvariantCulture)},{epsz.ToString(CultureInfo.InvariantCulture)}));") ' midpoint
             Dim stiffenerOriginId As Integer = entityId : entityId += 1
 
             ' setting the positive waler direction as the positive side 
-            sb.AppendLine($"#{entityId}= IFCDIRECTION(({localXDirection.X},{localXDirection.Y},{localXDirection.Z}));")
+            sb.AppendLine($"#{entityId}= IFCDIRECTION(({localXDirection.X.ToString(CultureInfo.InvariantCulture)},{localXDirection.Y.ToString(CultureInfo.InvariantCulture)},{localXDirection.Z.ToString(CultureInfo.InvariantCulture)}));")
             Dim stiffenerLocalXId As Integer = entityId : entityId += 1
 
             ' Stiffener-weld direction ie N1-N2 direction
-            sb.AppendLine($"#{entityId}= IFCDIRECTION(({localZDirection.X},{localZDirection.Y},{localZDirection.Z}));")
+            sb.AppendLine($"#{entityId}= IFCDIRECTION(({localZDirection.X.ToString(CultureInfo.InvariantCulture)},{localZDirection.Y.ToString(CultureInfo.InvariantCulture)},{localZDirection.Z.ToString(CultureInfo.InvariantCulture)}));")
             Dim stiffenerLocalZId As Integer = entityId : entityId += 1
 
             ' Create coordinate system for stiffener with both axes
@@ -557,7 +560,7 @@ Partial Module MOD_BIM_JSON_Export
             Dim productDefinitionId As Integer = entityId : entityId += 1
 
             ' Create plate element
-            sb.AppendLine($"#{entityId}= IFCPLATE('{GenerateIFCGUID()}',#4,'{stiffener.Name}','Stiffener plate for connection {connection.NAME}',$,#{stiffenerMidPointLocalPlacementId},#{productDefinitionId},$,.STIFFENER_PLATE.);")
+            sb.AppendLine($"#{entityId}= IFCPLATE('{GenerateIFCGUID()}',#4,'{If(stiffener.Name, "").Replace("'", "''")}','Stiffener plate for connection {If(connection.NAME, "").Replace("'", "''")}',$,#{stiffenerMidPointLocalPlacementId},#{productDefinitionId},$,.STIFFENER_PLATE.);")
             entityId += 1
 
             Return sb.ToString()
