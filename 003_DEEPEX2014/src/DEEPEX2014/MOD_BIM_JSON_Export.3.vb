@@ -103,11 +103,11 @@ Partial Module MOD_BIM_JSON_Export
             ' The first pass creates every section profile before any member is written, so
             ' profile entity ids are taken from EntityID ahead of element ids.
             For Each S3 In P3.Struts3D
-                If S3.StrutSectionType = Enums.DEEPEX_TYPESSECTIONS_Strut.SteelH AndAlso S3.SP_Index >= 0 AndAlso S3.SP_Index < P3.Struts.Count - 1 Then
+                If S3.StrutSectionType = Enums.DEEPEX_TYPESSECTIONS_Strut.SteelH AndAlso S3.SP_Index >= 0 AndAlso S3.SP_Index < P3.Struts.Count Then
                     Dim strut = P3.Struts(S3.SP_Index)
                     GetOrCreateSteelBeamProfile(strut.BM, EntityID, UniversalConvFactor, StrutProfiles, ProfileContentStorage, "STRUTSEC_")
                 End If
-                If S3.StrutSectionType = Enums.DEEPEX_TYPESSECTIONS_Strut.ConcreteStrut AndAlso S3.SP_Index >= 0 AndAlso S3.SP_Index < P3.Slabs.Count - 1 Then
+                If S3.StrutSectionType = Enums.DEEPEX_TYPESSECTIONS_Strut.ConcreteStrut AndAlso S3.SP_Index >= 0 AndAlso S3.SP_Index < P3.Slabs.Count Then
                     Dim CSEC = P3.Slabs(S3.SP_Index)
 
                     GetOrCreateConcreteProfile(CSEC, EntityID, UniversalConvFactor, ProfileContentStorage, "CONC_STRUT_")
@@ -389,7 +389,7 @@ GET_WALL_ROTATION:
                         Return ""
 
                 Case Enums.DEEPEX_TYPESSECTIONS_Strut.ConcreteStrut
-                        If S3.SP_Index >= 0 AndAlso S3.SP_Index < (P3.Slabs.GetUpperBound(0) - 1) Then
+                        If S3.SP_Index >= 0 AndAlso S3.SP_Index <= P3.Slabs.GetUpperBound(0) Then
                             Dim CSEC As MOD_ConcreteSections.ConcreteSection = P3.Slabs(S3.SP_Index)
                             Return ExportConcreteStrut3D_WithCuts(S3, CSEC, NN1, NN2, P3, EntityID, contextId, storeyPlacementId, strutId, STARTNORM_GLOBAL, EndNormal_Global, True, True, ReinforcementDetailLevel.FullyDetailed)
 
@@ -474,7 +474,7 @@ GET_WALL_ROTATION:
             keyLocalAxisZ.Z = 0
 
             If Not AllowCutStart Then
-                sb.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({NN1.X * unitConversionFactor},{NN1.Y * unitConversionFactor},{NN1.Z * unitConversionFactor}));")
+                sb.AppendLine(FormattableString.Invariant($"#{entityId}= IFCCARTESIANPOINT(({NN1.X * unitConversionFactor},{NN1.Y * unitConversionFactor},{NN1.Z * unitConversionFactor}));"))
             Else
 
                 'data will have a cutting plane at the top 
@@ -488,17 +488,17 @@ GET_WALL_ROTATION:
 
                 ' With a start cut the extrusion origin moves back by plateThickness along the
                 ' strut axis. The start plane at z = plateThickness then falls on NN1.
-                sb.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({NN1.X * unitConversionFactor - plateThickness * structureCenterNode.X},{NN1.Y * unitConversionFactor - plateThickness * structureCenterNode.Y},{NN1.Z * unitConversionFactor - plateThickness * structureCenterNode.Z}));") 'had to take off precise alignments to connection since this needs to do a HALFSPACESOLID to clip the node solids.
+                sb.AppendLine(FormattableString.Invariant($"#{entityId}= IFCCARTESIANPOINT(({NN1.X * unitConversionFactor - plateThickness * structureCenterNode.X},{NN1.Y * unitConversionFactor - plateThickness * structureCenterNode.Y},{NN1.Z * unitConversionFactor - plateThickness * structureCenterNode.Z}));")) 'had to take off precise alignments to connection since this needs to do a HALFSPACESOLID to clip the node solids.
             End If
 
             Dim cutPoint As Integer = entityId
             entityId += 1
 
-            sb.AppendLine($"#{entityId}= IFCDIRECTION(({keyLocalAxisX.X},{keyLocalAxisX.Y},{keyLocalAxisX.Z}));")
+            sb.AppendLine(FormattableString.Invariant($"#{entityId}= IFCDIRECTION(({keyLocalAxisX.X},{keyLocalAxisX.Y},{keyLocalAxisX.Z}));"))
             Dim refDirX_Id As Integer = entityId
             entityId += 1
 
-            sb.AppendLine($"#{entityId}= IFCDIRECTION(({keyLocalAxisZ.X},{keyLocalAxisZ.Y},{keyLocalAxisZ.Z}));")
+            sb.AppendLine(FormattableString.Invariant($"#{entityId}= IFCDIRECTION(({keyLocalAxisZ.X},{keyLocalAxisZ.Y},{keyLocalAxisZ.Z}));"))
             Dim refDirZ_Id As Integer = entityId
             entityId += 1
 
@@ -527,7 +527,7 @@ GET_WALL_ROTATION:
             Dim profileLocalPosId As Integer = entityId
             entityId += 1
 
-            sb.AppendLine($"#{entityId}= IFCEXTRUDEDAREASOLID(#{profileId},#{profileLocalPosId},#{extDirId},{strutLength});")
+            sb.AppendLine(FormattableString.Invariant($"#{entityId}= IFCEXTRUDEDAREASOLID(#{profileId},#{profileLocalPosId},#{extDirId},{strutLength});"))
             Dim baseSolidId As Integer = entityId
             entityId += 1
 
@@ -572,7 +572,7 @@ GET_WALL_ROTATION:
 
                 ' convert vector direction local axis to ifc global coordinate system.
 
-                sb.AppendLine($"#{entityId}= IFCDIRECTION(({WORK_ANGLE_DELTA},{0.0},{-1.0}));")
+                sb.AppendLine(FormattableString.Invariant($"#{entityId}= IFCDIRECTION(({WORK_ANGLE_DELTA},{0.0},{-1.0}));"))
                 cutDirection_Id = entityId
                 entityId += 1
 
@@ -582,7 +582,7 @@ GET_WALL_ROTATION:
 
                 ' This cutting only applies to some objects and not others - this could apply to both
                 Dim cutPointId As Integer
-                sb.AppendLine($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,{plateThickness}));")
+                sb.AppendLine(FormattableString.Invariant($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,{plateThickness}));"))
                 cutPointId = entityId
                 entityId += 1
 
@@ -654,7 +654,7 @@ GET_WALL_ROTATION:
 
                 ' convert vector direction local axis to ifc global coordinate system.
 
-                sb.AppendLine($"#{entityId}= IFCDIRECTION(({WORK_ANGLE_DELTA},{0.0},{-1.0}));")
+                sb.AppendLine(FormattableString.Invariant($"#{entityId}= IFCDIRECTION(({WORK_ANGLE_DELTA},{0.0},{-1.0}));"))
                 cutDirectionEnd_Id = entityId
                 entityId += 1
 
@@ -666,7 +666,7 @@ GET_WALL_ROTATION:
                 ' This is the extruded length minus one plateThickness, which puts the end plane
                 ' at NN2 whether or not the start was shifted back. Example: 10 m between nodes
                 ' with both cuts gives 10.8 − 0.4 = 10.4 m from the shifted origin.
-                sb.AppendLine($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,{Strut_Length}));")
+                sb.AppendLine(FormattableString.Invariant($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,{Strut_Length}));"))
                 cutPointEndId = entityId
                 entityId += 1
 
