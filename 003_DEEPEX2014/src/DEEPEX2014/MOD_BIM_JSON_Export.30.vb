@@ -188,16 +188,19 @@ Partial Module MOD_BIM_JSON_Export
 
                 ' Step 2: tendon anchor (element plane1) (mark 13)
 
+                ' The tendon or bar sits at its parent placement's origin, so its parent is the
+                ' assembly's placement (at the start point), which CreateSupportElementAnchorAssembly
+                ' writes just before the assembly element.
+                Dim tiebackAssemblyPlacementId As Integer = tiebackAssemblyId - 1
                 If tieback.Type = SE_TYPE.TIEBACK_MULTIPLE_STRAND Then
-                    ' In the three-node case the assembly ID goes into the argument slot that the
-                    ' two-node branch below fills with storeyPlacementId.
-                    supportElementId = CreateSupportElementTendonAnchor(supportElement, tieback, content, entityId, contextId, tiebackAssemblyId, startX, startY, startZ, endX, endY, endZ, convDX)
+                    supportElementId = CreateSupportElementTendonAnchor(supportElement, tieback, content, entityId, contextId, tiebackAssemblyPlacementId, startX, startY, startZ, endX, endY, endZ, convDX)
                 Else
-                    supportElementId = CreateSupportElementReinforcingBarAnchor(supportElement, tieback, content, entityId, contextId, tiebackAssemblyId, startX, startY, startZ, endX, endY, endZ, convDX)
+                    supportElementId = CreateSupportElementReinforcingBarAnchor(supportElement, tieback, content, entityId, contextId, tiebackAssemblyPlacementId, startX, startY, startZ, endX, endY, endZ, convDX)
                 End If
 
-                ' Step 3: grouted body (mark 14)
-                tiebackAnchorId = CreateSupportElementGroutedBody(supportElement, tieback, content, entityId, contextId, tiebackAssemblyId, middleX, middleY, middleZ, groutedBodyEndX, groutedBodyEndY, groutedBodyEndZ, convDX)
+                ' Step 3: grouted body (mark 14). Its points are absolute, so its parent is the
+                ' storey placement.
+                tiebackAnchorId = CreateSupportElementGroutedBody(supportElement, tieback, content, entityId, contextId, storeyPlacementId, middleX, middleY, middleZ, groutedBodyEndX, groutedBodyEndY, groutedBodyEndZ, convDX)
 
                 ' Step 4: connect tieback anchor and grouted body with the tieback support element anchor Assembly (mark 12) with relationship IFCRELAGGREGATES ( Section 15.4.4 )
 
@@ -422,7 +425,7 @@ Partial Module MOD_BIM_JSON_Export
             ' Create main pile container (IfcPile)
             pileId = entityId
             ' The description drops the dots, so ".COMPOSITE." becomes "COMPOSITE".
-            content.AppendLine($"#{pileId}= IFCPILE('{GenerateIFCGUID()}',#4,'{supportElement.Name}','Support Element Pile - {pileType.Replace(".", "")}',$,#{pileLocalPlacementId},$,$,.NOTDEFINED.,{pileType});")
+            content.AppendLine($"#{pileId}= IFCPILE('{GenerateIFCGUID()}',#4,'{If(supportElement.Name, "").Replace("'", "''")}','Support Element Pile - {pileType.Replace(".", "")}',$,#{pileLocalPlacementId},$,$,.NOTDEFINED.,{pileType});")
             entityId += 1
 
             ' Create pile segments for each pile section
@@ -441,13 +444,14 @@ Partial Module MOD_BIM_JSON_Export
                     If segmentLength > 0.001 Then
 
                         ' Calculate relative positions within the pile for this segment
-                        Dim segmentRelativeStartX As Double = dirX * segmentStartDistance
-                        Dim segmentRelativeStartY As Double = dirY * segmentStartDistance
-                        Dim segmentRelativeStartZ As Double = -dirZ * segmentStartDistance
+                        ' (pile placement frame, where the pile runs along local -Z)
+                        Dim segmentRelativeStartX As Double = 0.0
+                        Dim segmentRelativeStartY As Double = 0.0
+                        Dim segmentRelativeStartZ As Double = -segmentStartDistance
 
-                        Dim segmentRelativeEndX As Double = dirX * segmentEndDistance
-                        Dim segmentRelativeEndY As Double = dirY * segmentEndDistance
-                        Dim segmentRelativeEndZ As Double = -dirZ * segmentEndDistance
+                        Dim segmentRelativeEndX As Double = 0.0
+                        Dim segmentRelativeEndY As Double = 0.0
+                        Dim segmentRelativeEndZ As Double = -segmentEndDistance
 
                         Dim pileSegmentId As Integer = 0
 
@@ -503,9 +507,9 @@ Partial Module MOD_BIM_JSON_Export
                             ' Create beam position (local coordinates within pile)
                             Dim beamPositionLocalX As Double = beamX
                             Dim beamPositionLocalY As Double = beamY
-                            ' Every beam starts at the pile placement origin (Z = 0), not at its
-                            ' section's start distance.
-                            Dim beamPositionLocalZ As Double = 0.0
+                            ' Each beam starts at the lower end of its section, since it is
+                            ' extruded upward along the pile axis.
+                            Dim beamPositionLocalZ As Double = -pileSection.Lf * convL
 
                             ' Create beam location point
                             content.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({beamPositionLocalX.ToString("F6")},{beamPositionLocalY.ToString("F6")},{beamPositionLocalZ.ToString("F6")}));")
@@ -548,9 +552,8 @@ Partial Module MOD_BIM_JSON_Export
                             Dim beamExtrusionPositionId As Integer = entityId
                             entityId += 1
 
-                            ' Each beam is extruded over the full, clamped pile length, regardless
-                            ' of its section's Li and Lf.
-                            content.AppendLine($"#{entityId}= IFCEXTRUDEDAREASOLID(#{beamProfileId},#{beamExtrusionPositionId},#{pileDirectionVectorId},{pileLength.ToString("F6")});")
+                            ' Each beam is extruded over its section's length, from Lf to Li.
+                            content.AppendLine($"#{entityId}= IFCEXTRUDEDAREASOLID(#{beamProfileId},#{beamExtrusionPositionId},#{pileDirectionVectorId},{((pileSection.Lf - pileSection.Li) * convL).ToString("F6")});")
                             Dim beamExtrusionId As Integer = entityId
                             entityId += 1
 
@@ -569,7 +572,7 @@ Partial Module MOD_BIM_JSON_Export
                             Dim beamName As String = $"{supportElement.Name}_SteelBeam_{b + 1}_{positionedBeam.BM.Name}"
                             Dim beamDescription As String = $"Positioned Steel Beam - {If(positionedBeam.IsInternal, "Internal", "External")} - {positionedBeam.BM.Name}"
 
-                            content.AppendLine($"#{entityId}= IFCBEAM('{beamGuid}',#4,'{beamName}','{beamDescription}',$,#{beamLocalPlacementId},#{beamProductDefinitionId},'Tag',$);")
+                            content.AppendLine($"#{entityId}= IFCBEAM('{beamGuid}',#4,'{beamName.Replace("'", "''")}','{beamDescription.Replace("'", "''")}',$,#{beamLocalPlacementId},#{beamProductDefinitionId},'Tag',$);")
                             Dim beamElementId As Integer = entityId
                             entityId += 1
 
@@ -669,7 +672,7 @@ Partial Module MOD_BIM_JSON_Export
 
             ' Create pile segment as IfcColumn (as specified in Section 8.2.2)
             Dim segmentId As Integer = entityId
-            content.AppendLine($"#{segmentId}= IFCCOLUMN('{GenerateIFCGUID()}',#4,'{supportElement.Name}_Segment_{segmentIndex}','Support Element Pile Segment',$,#{segmentLocalPlacementId},#{segmentProductDefinitionId},$,$);")
+            content.AppendLine($"#{segmentId}= IFCCOLUMN('{GenerateIFCGUID()}',#4,'{If(supportElement.Name, "").Replace("'", "''")}_Segment_{segmentIndex}','Support Element Pile Segment',$,#{segmentLocalPlacementId},#{segmentProductDefinitionId},$,$);")
             entityId += 1
 
             Return segmentId
