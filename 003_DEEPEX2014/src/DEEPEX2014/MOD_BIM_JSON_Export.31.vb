@@ -39,6 +39,7 @@ Partial Module MOD_BIM_JSON_Export
                             If SE.Type = SEType.GeoGridPileAnchor AndAlso
                                SE.MyPile IsNot Nothing AndAlso
                                SE.MyPile.MyPile IsNot Nothing AndAlso
+                               SE.MyPile.MyPile.MyPile IsNot Nothing AndAlso
                                SE.MyPile.MyPile.MyPile.Li IsNot Nothing Then
 
                                 ' Process each section of the pile shaft
@@ -147,8 +148,8 @@ Partial Module MOD_BIM_JSON_Export
 
             ' The cached id is the last entity written by the calls above. For a section with
             ' steel beams that is the last beam profile; otherwise it is the concrete profile. If
-            ' nothing was written, it is the id just below the counter on entry.
-            Dim lastProfileEntityId As Integer = entityId - 1
+            ' nothing was written, it is 0, the default profile.
+            Dim lastProfileEntityId As Integer = If(entityId > originalEntityId, entityId - 1, 0)
             PileSectionProfiles(sectionKey) = lastProfileEntityId
 
             Return lastProfileEntityId
