@@ -1,5 +1,6 @@
 Imports Newtonsoft.Json
 Imports System.Text
+Imports System.Globalization
 
 Namespace DEEPEX2014
 Partial Module MOD_BIM_JSON_Export
@@ -41,7 +42,7 @@ Partial Module MOD_BIM_JSON_Export
             ' entityId is the next free number and every reference points to an id already
             ' written. The ordering must stay point, direction, placement, profile, solid,
             ' representation, proxy.
-            content.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({transX.ToString("F6")},{transY.ToString("F6")},{transZ.ToString("F6")}));")
+            content.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({transX.ToString("F6", CultureInfo.InvariantCulture)},{transY.ToString("F6", CultureInfo.InvariantCulture)},{transZ.ToString("F6", CultureInfo.InvariantCulture)}));")
             Dim axisLocationId = entityId
             entityId += 1
 
@@ -50,7 +51,7 @@ Partial Module MOD_BIM_JSON_Export
             Dim dirX = If(cylLength > 0, (endX - startX) / cylLength, 1.0)
             Dim dirY = If(cylLength > 0, (endY - startY) / cylLength, 0.0)
             Dim dirZ = If(cylLength > 0, (endZ - startZ) / cylLength, 0.0)
-            content.AppendLine($"#{entityId}= IFCDIRECTION(({dirX.ToString("F6")},{dirY.ToString("F6")},{dirZ.ToString("F6")}));")
+            content.AppendLine($"#{entityId}= IFCDIRECTION(({dirX.ToString("F6", CultureInfo.InvariantCulture)},{dirY.ToString("F6", CultureInfo.InvariantCulture)},{dirZ.ToString("F6", CultureInfo.InvariantCulture)}));")
             Dim axisDirectionId = entityId
             entityId += 1
 
@@ -67,7 +68,7 @@ Partial Module MOD_BIM_JSON_Export
             entityId += 1
 
             ' Circular profile for grout
-            content.AppendLine($"#{entityId}= IFCCIRCLEPROFILEDEF(.AREA.,'GroutProfile_D{tieback.Dfix}',$,{(diameter / 2).ToString("F6")});")
+            content.AppendLine($"#{entityId}= IFCCIRCLEPROFILEDEF(.AREA.,'GroutProfile_D{tieback.Dfix}',$,{(diameter / 2).ToString("F6", CultureInfo.InvariantCulture)});")
             Dim circleProfileId = entityId
             entityId += 1
 
@@ -81,7 +82,7 @@ Partial Module MOD_BIM_JSON_Export
             entityId += 1
 
             ' Extrusion solid
-            content.AppendLine($"#{entityId}= IFCEXTRUDEDAREASOLID(#{circleProfileId},#{profilePlacementId},#11,{cylLength.ToString("F6")});")
+            content.AppendLine($"#{entityId}= IFCEXTRUDEDAREASOLID(#{circleProfileId},#{profilePlacementId},#11,{cylLength.ToString("F6", CultureInfo.InvariantCulture)});")
             Dim solidId = entityId
             entityId += 1
 
@@ -100,7 +101,7 @@ Partial Module MOD_BIM_JSON_Export
             Dim proxyId = entityId
             ' A new GUID is generated on every call, so exporting the same model twice gives
             ' different GlobalIds.
-            content.AppendLine($"#{proxyId}= IFCBUILDINGELEMENTPROXY('{GenerateIFCGUID()}',#4,'{supportElement.Name}_Grout','Support Element Grouted Body',$,#{localPlacementId},#{productShapeId},$,.NOTDEFINED.);")
+            content.AppendLine($"#{proxyId}= IFCBUILDINGELEMENTPROXY('{GenerateIFCGUID()}',#4,'{If(supportElement.Name, "").Replace("'", "''")}_Grout','Support Element Grouted Body',$,#{localPlacementId},#{productShapeId},$,.NOTDEFINED.);")
             entityId += 1
 
             Return proxyId
@@ -120,7 +121,7 @@ Partial Module MOD_BIM_JSON_Export
     ByRef startZ As Double) As Integer
 
             ' Create point and direction for local placement (using start position)
-            content.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({startX.ToString("F6")},{startY.ToString("F6")},{startZ.ToString("F6")}));")
+            content.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({startX.ToString("F6", CultureInfo.InvariantCulture)},{startY.ToString("F6", CultureInfo.InvariantCulture)},{startZ.ToString("F6", CultureInfo.InvariantCulture)}));")
             Dim axisLocationId = entityId
             entityId += 1
 
@@ -138,7 +139,7 @@ Partial Module MOD_BIM_JSON_Export
             ' The pile carries a placement but no representation ($). It is positioned at the
             ' start point with the shared #11/#12 axes, so it is not aligned with the pile
             ' direction. The segments hold their own orientation.
-            content.AppendLine($"#{pileId}= IFCPILE('{GenerateIFCGUID()}',#4,'{supportElement.Name}','Support Element Pile',$,#{pilePlacementId},$,$,.NOTDEFINED.,.NOTDEFINED.);")
+            content.AppendLine($"#{pileId}= IFCPILE('{GenerateIFCGUID()}',#4,'{If(supportElement.Name, "").Replace("'", "''")}','Support Element Pile',$,#{pilePlacementId},$,$,.NOTDEFINED.,.NOTDEFINED.);")
             entityId += 1
 
             Return pileId
@@ -181,13 +182,13 @@ Partial Module MOD_BIM_JSON_Export
             Dim pointX = startX
             Dim pointY = startY
             Dim pointZ = startZ
-            content.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({pointX.ToString("F6")},{pointY.ToString("F6")},{pointZ.ToString("F6")}));")
+            content.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({pointX.ToString("F6", CultureInfo.InvariantCulture)},{pointY.ToString("F6", CultureInfo.InvariantCulture)},{pointZ.ToString("F6", CultureInfo.InvariantCulture)}));")
             Dim axisLocationId = entityId
             entityId += 1
 
             ' The axis comes from the caller, not from start and end. If the two disagree, the
             ' solid has the start-to-end length but points along the caller's direction.
-            content.AppendLine($"#{entityId}= IFCDIRECTION(({dirX.ToString("F6")},{dirY.ToString("F6")},{dirZ.ToString("F6")}));")
+            content.AppendLine($"#{entityId}= IFCDIRECTION(({dirX.ToString("F6", CultureInfo.InvariantCulture)},{dirY.ToString("F6", CultureInfo.InvariantCulture)},{dirZ.ToString("F6", CultureInfo.InvariantCulture)}));")
             Dim axisDirectionId = entityId
             entityId += 1
 
@@ -210,7 +211,7 @@ Partial Module MOD_BIM_JSON_Export
             entityId += 1
 
             ' Create IfcExtrudedAreaSolid for this segment (regular - no taper)
-            content.AppendLine($"#{entityId}= IFCEXTRUDEDAREASOLID(#{profileId},#{extrudedPlacementId},#11,{segmentLength.ToString("F6")});")
+            content.AppendLine($"#{entityId}= IFCEXTRUDEDAREASOLID(#{profileId},#{extrudedPlacementId},#11,{segmentLength.ToString("F6", CultureInfo.InvariantCulture)});")
             Dim solidId = entityId
             entityId += 1
 
@@ -226,7 +227,7 @@ Partial Module MOD_BIM_JSON_Export
 
             ' Create IfcBuildingElementProxy for this segment (proper subcomponent)
             Dim segmentProxyId = entityId
-            content.AppendLine($"#{segmentProxyId}= IFCBUILDINGELEMENTPROXY('{GenerateIFCGUID()}',#4,'{supportElement.Name}_Segment_{segmentIndex}','Support Element Pile Segment',$,#{segmentPlacementId},#{productShapeId},$,.NOTDEFINED.);")
+            content.AppendLine($"#{segmentProxyId}= IFCBUILDINGELEMENTPROXY('{GenerateIFCGUID()}',#4,'{If(supportElement.Name, "").Replace("'", "''")}_Segment_{segmentIndex}','Support Element Pile Segment',$,#{segmentPlacementId},#{productShapeId},$,.NOTDEFINED.);")
             entityId += 1
 
             Return segmentProxyId
