@@ -111,7 +111,8 @@ Partial Module MOD_BIM_JSON_Export
             }
             Dim upDirection As New NODE(False)
 
-            ' IsFlat takes global Z as the profile's reference direction, otherwise global Y. The
+            ' IsFlat takes global Z as the profile's reference direction, otherwise global Y (global X
+            ' for a strut running along global Y). The
             ' clip normals below tilt in the matching local plane.
             If strut.BM.IsFlat Then
                 upDirection.X = 0.0
@@ -121,11 +122,15 @@ Partial Module MOD_BIM_JSON_Export
                 upDirection.X = 0.0
                 upDirection.Y = 1.0
                 upDirection.Z = 0.0
+                If Math.Abs(directionNormalized.X) < 0.00001 AndAlso Math.Abs(directionNormalized.Z) < 0.00001 Then
+                    upDirection.X = 1.0
+                    upDirection.Y = 0.0
+                End If
             End If
 
             'CREATE CARTESIAN POINT START
             If AllowCutStart = False Then
-                content.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({NN1.X * conversionFactor},{NN1.Y * conversionFactor},{NN1.Z * conversionFactor}));")
+                content.AppendLine(FormattableString.Invariant($"#{entityId}= IFCCARTESIANPOINT(({NN1.X * conversionFactor},{NN1.Y * conversionFactor},{NN1.Z * conversionFactor}));"))
             Else
                 Dim startPtCircle = strutDirection.Clone(False)
                 startPtCircle.X *= 1 / strutLength
@@ -134,7 +139,7 @@ Partial Module MOD_BIM_JSON_Export
                 ' With a start cut, the extrusion begins maxProfileDimension before NN1 along the
                 ' unit strut direction. That puts NN1 at local Z = maxProfileDimension, where the
                 ' start clipping plane is placed.
-                content.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({NN1.X * conversionFactor - (maxProfileDimension * startPtCircle.X)},{NN1.Y * conversionFactor - (maxProfileDimension * startPtCircle.Y)},{NN1.Z * conversionFactor - (maxProfileDimension * startPtCircle.Z)}));")
+                content.AppendLine(FormattableString.Invariant($"#{entityId}= IFCCARTESIANPOINT(({NN1.X * conversionFactor - (maxProfileDimension * startPtCircle.X)},{NN1.Y * conversionFactor - (maxProfileDimension * startPtCircle.Y)},{NN1.Z * conversionFactor - (maxProfileDimension * startPtCircle.Z)}));"))
             End If
 
 
@@ -348,10 +353,10 @@ Partial Module MOD_BIM_JSON_Export
         ''' <param name="ExtraIdentifier">Extra identifier for the profile</param>
         ''' <returns>Unique key for caching</returns>
         Private Shared Function GetSteelBeamProfileKey(ByRef beam As SteelBeam, Optional ByVal ExtraIdentifier As String = "") As String
-            ' Example: prefix "STRUTSEC_", Type 0, DES "HEB300", D 300, bf 300, tf 19, tw 11 give
-            ' "STRUTSEC_0_HEB300_300_300_19_11". The prefix keeps strut sections apart from other
+            ' Example: prefix "STRUTSEC_", Type 0, DES "HEB300", D 300, bf 300, tf 19, tw 11, tP 0 give
+            ' "STRUTSEC_0_HEB300_300_300_19_11_0". The prefix keeps strut sections apart from other
             ' cached sections with equal dimensions.
-            Return String.Format("{0}{1}_{2}_{3}_{4}_{5}_{6}", ExtraIdentifier, beam.Type, beam.DES, beam.D, beam.bf, beam.tf, beam.tw)
+            Return String.Format("{0}{1}_{2}_{3}_{4}_{5}_{6}_{7}", ExtraIdentifier, beam.Type, beam.DES, beam.D, beam.bf, beam.tf, beam.tw, beam.tP)
         End Function
 
         ''' <summary>
@@ -443,7 +448,8 @@ Partial Module MOD_BIM_JSON_Export
             If radius < 0.001 Then radius = 0.3
             If wallThickness < 0.00001 Then wallThickness = 0.001
 
-            ' Create circular profile def
+            ' Create circular profile def: type 5 (SteelBeam_Type_SolidPipe) is the solid round
+            ' bar, type 1 (SteelBeam_Type_Pipe) the hollow pipe.
             If beam.Type = 5 Then
                 content.AppendLine($"#{entityId}= IFCCIRCLEPROFILEDEF(.AREA.,'{beam.DES}',#{axisRefId},{radius.ToString("F6")});")
             Else
