@@ -198,10 +198,10 @@ Partial Module MOD_3D_ProjectDraw
 
                         ' The step sign follows the drawing direction, so each loop below walks
                         ' from MyX1 toward MyX2. In the increasing direction, lengths below 1 are
-                        ' raised to 1 before scaling.
-                        If MyX2 > MyX1 Then
-                            mypos1 = Max(MySP.LuV, 1) * ScaleX
-                            mypos2 = Max(MySP.LuH, 1) * ScaleX
+                        ' raised to 1 before scaling, and the step to at least 1 px.
+                        If MyX2 >= MyX1 Then
+                            mypos1 = Max(Max(MySP.LuV, 1) * ScaleX, 1)
+                            mypos2 = Max(Max(MySP.LuH, 1) * ScaleX, 1)
                         Else
                             mypos1 = -MySP.LuV * ScaleX
                             mypos2 = -MySP.LuH * ScaleX
