@@ -836,7 +836,7 @@ Public Module MOD_Slabs
                 Dim yy2 As Double
                 ' The tick spacing is LuV in pixels, with at least 1 unit when the band runs to
                 ' the right.
-                If XB > Xa Then yy2 = Math.Max(MySP.LuV, 1.0#) * ScaleX Else yy2 = -MySP.LuV * ScaleX
+                If XB >= Xa Then yy2 = Math.Max(Math.Max(MySP.LuV, 1.0#) * ScaleX, 1.0#) Else yy2 = -MySP.LuV * ScaleX
                 iY = YB - 6
                 Xy = YB - 2
                 xxx = YB + 2
