@@ -90,11 +90,11 @@ Partial Module MOD_3D_ProjectDraw
                 ' conversion rather than the plain X scale.
                 Dim ScY As Double = ScX * ConvX
 
-                Pass_Strut_To_Beam(P3.Struts(i), TempBM)
-                BEAMFILL = P3.Struts(i).BM.Rotation
+                Pass_Strut_To_Beam(MyStrut, TempBM)
+                BEAMFILL = MyStrut.BM.Rotation
 
 
-                If P3.Struts(i).IsDoubleMember = False Then
+                If MyStrut.IsDoubleMember = False Then
                     ' Only the horizontal part of the free length is drawn. With Lfree 10 and
                     ' Angle 30°, the plan length is 10 × cos 30° ≈ 8.66.
                     N2.X = Xcoord + MySP.Lfree * Cos(THETArad) * Cos(MySP.Angle * PI / 180)
@@ -109,24 +109,24 @@ Partial Module MOD_3D_ProjectDraw
                     ' Each member of a pair is shifted half of Hspace at right angles to the strut
                     ' direction. With THETArad 0 and Hspace 1.0, the two lines sit 0.5 below and
                     ' 0.5 above Ycoord.
-                    N1.X = Xcoord + P3.Struts(i).Hspace * 0.5 * Sin(THETArad)
-                    N1.Y = Ycoord - P3.Struts(i).Hspace * 0.5 * Cos(THETArad)
-                    N2.X = Xcoord + MySP.Lfree * Cos(THETArad) * Cos(MySP.Angle * PI / 180) + P3.Struts(i).Hspace * 0.5 * Sin(THETArad)
-                    N2.Y = Ycoord + MySP.Lfree * Sin(THETArad) * Cos(MySP.Angle * PI / 180) - P3.Struts(i).Hspace * 0.5 * Cos(THETArad)
+                    N1.X = Xcoord + MyStrut.Hspace * 0.5 * Sin(THETArad)
+                    N1.Y = Ycoord - MyStrut.Hspace * 0.5 * Cos(THETArad)
+                    N2.X = Xcoord + MySP.Lfree * Cos(THETArad) * Cos(MySP.Angle * PI / 180) + MyStrut.Hspace * 0.5 * Sin(THETArad)
+                    N2.Y = Ycoord + MySP.Lfree * Sin(THETArad) * Cos(MySP.Angle * PI / 180) - MyStrut.Hspace * 0.5 * Cos(THETArad)
 
                     Call DrawPlan_Beam(g, TempBM, Xo, Yo, MyG, ScX, ScY, N1, N2, BEAMFILL, , , , , , Brushes.Crimson, True)
 
 
-                    N3.X = Xcoord - P3.Struts(i).Hspace * 0.5 * Sin(THETArad)
-                    N3.Y = Ycoord + P3.Struts(i).Hspace * 0.5 * Cos(THETArad)
-                    N4.X = Xcoord + MySP.Lfree * Cos(THETArad) * Cos(MySP.Angle * PI / 180) - P3.Struts(i).Hspace * 0.5 * Sin(THETArad)
-                    N4.Y = Ycoord + MySP.Lfree * Sin(THETArad) * Cos(MySP.Angle * PI / 180) + P3.Struts(i).Hspace * 0.5 * Cos(THETArad)
+                    N3.X = Xcoord - MyStrut.Hspace * 0.5 * Sin(THETArad)
+                    N3.Y = Ycoord + MyStrut.Hspace * 0.5 * Cos(THETArad)
+                    N4.X = Xcoord + MySP.Lfree * Cos(THETArad) * Cos(MySP.Angle * PI / 180) - MyStrut.Hspace * 0.5 * Sin(THETArad)
+                    N4.Y = Ycoord + MySP.Lfree * Sin(THETArad) * Cos(MySP.Angle * PI / 180) + MyStrut.Hspace * 0.5 * Cos(THETArad)
 
                     Call DrawPlan_Beam(g, TempBM, Xo, Yo, MyG, ScX, ScY, N3, N4, BEAMFILL, , , , , , Brushes.Crimson, True)
 
                     ' The braces are drawn after both members, so they lie on top of them and use
                     ' all four end nodes.
-                    Call DrawPlan_StrutFlangeBracesDoubleStrut(g, P3.Struts(i), Xo, Yo, MyG, ScX, ScY, N1, N2, N3, N4)
+                    Call DrawPlan_StrutFlangeBracesDoubleStrut(g, MyStrut, Xo, Yo, MyG, ScX, ScY, N1, N2, N3, N4)
 
                 End If
             End If
