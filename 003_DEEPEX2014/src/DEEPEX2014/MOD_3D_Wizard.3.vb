@@ -505,6 +505,7 @@ Partial Module MOD_3D_Wizard
                             Dim DA As Double = Math.Round(D1 - (DS / 2), 3)
                             For I2 = 1 To N
                                 DA += DS
+                                i += 1
                                 STR3D.Add(New Strut3DD(False, P3))
                                 k = STR3D.Count - 1
                                 Define_Strut3D(STR3D(k), (NameChar + CStr(i)), DA, DA, True, True, nOWL + 1, nOWL + 3, iSTRUTsection, WLS(nOWL + 1).N1, WLS(nOWL + 3).N2, Space, NumElev + MyN0, StrutSectionType, True, P3)
