@@ -1017,8 +1017,8 @@ Public Module MOD_Anchors3D
 						If Me.UseWale2 = False Then
 							DSINDEX = WP(wp_index1).DS_Index
 							SP_Index1 = WS(Me.WS_Index1).SP_Index
-							If DS(DSINDEX).Supports.Count - 1 <= SP_Index1 Then
-								If SP_Index1 >= 0 And DS(DSINDEX).Supports(SP_Index1).Type = 0 Then
+							If DS(DSINDEX).Supports.Count - 1 >= SP_Index1 Then
+								If SP_Index1 >= 0 AndAlso DS(DSINDEX).Supports(SP_Index1).Type = 0 Then
 									DD = DS(DSINDEX).Supports(SP_Index1).Angle
 								Else
 									DD = Me.angleZ
