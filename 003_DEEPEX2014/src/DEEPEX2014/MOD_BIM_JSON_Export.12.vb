@@ -102,7 +102,7 @@ Partial Module MOD_BIM_JSON_Export
                         ' falls back to "Concrete" when that index is outside the array.
                         Dim materialName As String = If(P3.Concrete IsNot Nothing AndAlso rebarIndex < P3.Concrete.Length, P3.Concrete(rebarIndex).Name, "Concrete")
 
-                        sb.AppendLine($"#{entityId}= IFCRELASSOCIATESMATERIAL('{GenerateIFCGUID()}',#4,'Concrete Waler Material Association','{materialName} concrete for walers',({walerIfcRefs}),#{rebarMatInfo.MaterialId});")
+                        sb.AppendLine($"#{entityId}= IFCRELASSOCIATESMATERIAL('{GenerateIFCGUID()}',#4,'Concrete Waler Material Association','{materialName?.Replace("'", "''")} concrete for walers',({walerIfcRefs}),#{rebarMatInfo.MaterialId});")
                         entityId += 1
 
                         sb.AppendLine($"#{entityId}= IFCRELDEFINESBYPROPERTIES('{GenerateIFCGUID()}',#4,'Concrete Waler Material Properties','Concrete properties for walers',({walerIfcRefs}),#{rebarMatInfo.PropertySetId});")
@@ -138,7 +138,7 @@ Partial Module MOD_BIM_JSON_Export
                         ' Falls back to "Timber" when the timber array is missing or too short.
                         Dim materialName As String = If(P3.Timber IsNot Nothing AndAlso wallerTimberIndex < P3.Timber.Length, P3.Timber(wallerTimberIndex).Name, "Timber")
 
-                        sb.AppendLine($"#{entityId}= IFCRELASSOCIATESMATERIAL('{GenerateIFCGUID()}',#4,'Timber Waler Material Association','{materialName} timber for walers',({walerIfcRefs}),#{timberMatInfo.MaterialId});")
+                        sb.AppendLine($"#{entityId}= IFCRELASSOCIATESMATERIAL('{GenerateIFCGUID()}',#4,'Timber Waler Material Association','{materialName?.Replace("'", "''")} timber for walers',({walerIfcRefs}),#{timberMatInfo.MaterialId});")
                         entityId += 1
 
                         sb.AppendLine($"#{entityId}= IFCRELDEFINESBYPROPERTIES('{GenerateIFCGUID()}',#4,'Timber Waler Material Properties','Timber properties for walers',({walerIfcRefs}),#{timberMatInfo.PropertySetId});")
