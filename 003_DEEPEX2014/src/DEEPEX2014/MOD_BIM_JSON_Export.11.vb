@@ -335,7 +335,7 @@ Partial Module MOD_BIM_JSON_Export
             Dim rotationLabel As String = If(AngleFromHorizontalRad <> 0, $" (Rotated {AngleFromHorizontalRad * 180 / Math.PI:F1}°)", "")
             ' The assembly reuses the storey placement instead of getting its own, and has no
             ' shape.
-            ifcContent.AppendLine($"#{entityId}= IFCELEMENTASSEMBLY('{AssemblyGuid}',#4,'{wsec.BM.DES}_DOUBLE_CHANNEL','Double Channel Waler Assembly{rotationLabel}',$,#{storeyPlacementId},$,'NOTDEFINED',$);")
+            ifcContent.AppendLine($"#{entityId}= IFCELEMENTASSEMBLY('{AssemblyGuid}',#4,'{wsec.BM.DES}_DOUBLE_CHANNEL','Double Channel Waler Assembly{rotationLabel}',$,#{storeyPlacementId},$,$,.NOTDEFINED.,.NOTDEFINED.);")
             Dim AssemblyID As Integer = entityId
             entityId += 1
 
