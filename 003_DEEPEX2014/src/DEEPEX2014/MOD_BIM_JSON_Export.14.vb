@@ -59,7 +59,7 @@ Partial Module MOD_BIM_JSON_Export
             Dim centerAxisRef As Integer = entityId : entityId += 1
 
             ' 3. Create the hollow circle profile
-            content.AppendLine($"#{entityId}= IFCCIRCLEHOLLOWPROFILEDEF(.AREA.,'{concreteSection.Name}',#{centerAxisRef},{outerRadius.ToString("F6")},{thickness.ToString("F6")});")
+            content.AppendLine($"#{entityId}= IFCCIRCLEHOLLOWPROFILEDEF(.AREA.,'{concreteSection.Name?.Replace("'", "''")}',#{centerAxisRef},{outerRadius.ToString("F6")},{thickness.ToString("F6")});")
             entityId += 1
         End Sub
 
@@ -96,7 +96,7 @@ Partial Module MOD_BIM_JSON_Export
             Dim polylineId As Integer = entityId : entityId += 1
 
             ' Create arbitrary closed profile
-            content.AppendLine($"#{entityId}= IFCARBITRARYCLOSEDPROFILEDEF(.AREA.,'{concreteSection.Name}',#{polylineId});")
+            content.AppendLine($"#{entityId}= IFCARBITRARYCLOSEDPROFILEDEF(.AREA.,'{concreteSection.Name?.Replace("'", "''")}',#{polylineId});")
             ' The closed profile is the last entity written, which fits the entityId - 1 rule used
             ' by the profile caches.
             entityId += 1
@@ -188,7 +188,7 @@ Partial Module MOD_BIM_JSON_Export
             output.AppendLine($"#{entityId}= IFCAXIS2PLACEMENT2D(#{pointId},$);")
             Dim circlePlacementId As Integer = entityId : entityId += 1
 
-            output.AppendLine($"#{entityId}= IFCCIRCLEPROFILEDEF(.AREA.,'{wallSection.Name}_ConcreteFill',#{circlePlacementId},{(diameter / 2.0).ToString("F6")});")
+            output.AppendLine($"#{entityId}= IFCCIRCLEPROFILEDEF(.AREA.,'{wallSection.Name?.Replace("'", "''")}_ConcreteFill',#{circlePlacementId},{(diameter / 2.0).ToString("F6")});")
             Dim circleProfileId As Integer = entityId : entityId += 1
 
             ' Create placement
@@ -212,7 +212,7 @@ Partial Module MOD_BIM_JSON_Export
 
             Dim guid = GenerateIFCGUID()
             Dim name = $"{baseName}_Concrete"
-            Dim description = $"Soldier Pile Concrete Fill - {wallSection.Name}"
+            Dim description = $"Soldier Pile Concrete Fill - {wallSection.Name?.Replace("'", "''")}"
 
             output.AppendLine($"#{entityId}= IFCBEAM('{guid}',#4,'{name}','{description}',$,#{itemPlacementId},#{productDefinitionId},'Tag',$);")
 
@@ -264,7 +264,7 @@ Partial Module MOD_BIM_JSON_Export
 
             Dim guid = GenerateIFCGUID()
             Dim name As String = $"{itemName}_Concrete"
-            Dim description As String = $"Concrete Fill - {concreteSection.Name}"
+            Dim description As String = $"Concrete Fill - {concreteSection.Name?.Replace("'", "''")}"
 
             ' The pile is written with the .DRIVEN. construction type.
             output.AppendLine($"#{entityId}= IFCPILE('{guid}',#4,'{name}','{description}',$,#{pilePlacementId},#{productDefId},$,.DRIVEN.,$);")
