@@ -607,7 +607,7 @@ Partial Module MOD_BIM_JSON_Export
             Dim pileTypeName As String = $"SHEET_PILE_{wsec.Name}"
             Dim pileTypeDescription As String = $"Steel Sheet Pile Component"
 
-            contentStorage.AppendLine($"#{entityId}= IFCPILETYPE('{pileTypeGuid}',#4,'{pileTypeName}','{pileTypeDescription}',$,$,$,$,$,.USERDEFINED.,'SHEET_PILE');")
+            contentStorage.AppendLine($"#{entityId}= IFCPILETYPE('{pileTypeGuid}',#4,'{pileTypeName.Replace("'", "''")}','{pileTypeDescription}',$,$,$,$,$,.USERDEFINED.,'SHEET_PILE');")
             Dim pileTypeId As Integer = entityId
             entityId += 1
 
