@@ -428,7 +428,7 @@ Partial Module MOD_BIM_JSON_Export
                 If SmallerComponentIDs.Count > 1 Then
                     ' Create IFCELEMENTASSEMBLY
                     Dim elementAssemblyGuid As String = GenerateIFCGUID()
-                    MyWallSectionProfileContentStorage.AppendLine($"#{entityID}= IFCELEMENTASSEMBLY('{elementAssemblyGuid}',#4,'{wsec.Name}','DeepEX Wall Section Assembly',$,$,$,$,.NOTDEFINED.);")
+                    MyWallSectionProfileContentStorage.AppendLine($"#{entityID}= IFCELEMENTASSEMBLY('{elementAssemblyGuid}',#4,'{wsec.Name?.Replace("'", "''")}','DeepEX Wall Section Assembly',$,$,$,$,.NOTDEFINED.,.NOTDEFINED.);")
                     ' The assembly's number is captured before the counter moves on, because
                     ' IFCRELAGGREGATES names it as the parent.
                     assemblyId = entityID
