@@ -185,7 +185,7 @@ Partial Module MOD_BIM_JSON_Export
             entityId += 1
 
             ' Slab dimensions
-            result.AppendLine($"#{entityId}= IFCPROPERTYSINGLEVALUE('SlabThickness',$,IFCREAL({slabSection.H}),$);")
+            result.AppendLine($"#{entityId}= IFCPROPERTYSINGLEVALUE('SlabThickness',$,IFCREAL({slabSection.H.ToString(CultureInfo.InvariantCulture)}),$);")
             ' This is the section's H as stored, not multiplied by convL. It can therefore differ
             ' from the extruded thickness used for the geometry.
             propertyIds.Add(entityId)
@@ -216,7 +216,7 @@ Partial Module MOD_BIM_JSON_Export
                     propertyIds.Add(entityId)
                     entityId += 1
 
-                    result.AppendLine($"#{entityId}= IFCPROPERTYSINGLEVALUE('TopRebarTotalArea',$,IFCREAL({topTotalArea}),$);")
+                    result.AppendLine($"#{entityId}= IFCPROPERTYSINGLEVALUE('TopRebarTotalArea',$,IFCREAL({topTotalArea.ToString(CultureInfo.InvariantCulture)}),$);")
                     propertyIds.Add(entityId)
                     entityId += 1
 
@@ -246,7 +246,7 @@ Partial Module MOD_BIM_JSON_Export
                     propertyIds.Add(entityId)
                     entityId += 1
 
-                    result.AppendLine($"#{entityId}= IFCPROPERTYSINGLEVALUE('BottomRebarTotalArea',$,IFCREAL({botTotalArea}),$);")
+                    result.AppendLine($"#{entityId}= IFCPROPERTYSINGLEVALUE('BottomRebarTotalArea',$,IFCREAL({botTotalArea.ToString(CultureInfo.InvariantCulture)}),$);")
                     propertyIds.Add(entityId)
                     entityId += 1
 
