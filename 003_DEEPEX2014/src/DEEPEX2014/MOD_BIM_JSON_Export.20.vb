@@ -529,7 +529,7 @@ Partial Module MOD_BIM_JSON_Export
             ' The assembly name is the anchor name plus "_Assembly", for example W06-001 becomes
             ' W06-001_Assembly.
             content.AppendLine(String.Format("#{0}= IFCELEMENTASSEMBLY('{1}',#4,'{2}_Assembly','DeepEX Anchor Assembly',$,#{3},$,$,$,.NOTDEFINED.);",
-                                        entityId, assemblyGuid, anchor.Name, assemblyPlacementId))
+                                        entityId, assemblyGuid, anchor.Name?.Replace("'", "''"), assemblyPlacementId))
 
             Dim assemblyId As Integer = entityId
             entityId += 1
