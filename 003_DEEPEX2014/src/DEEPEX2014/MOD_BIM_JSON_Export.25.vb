@@ -75,7 +75,8 @@ Partial Module MOD_BIM_JSON_Export
                     Dim extrudedGroundSolidId As Integer = CreateExtrudedGroundSurfaceWithCuts(perimeterNodes, groundLevel, convL, globalEntityId, subContextId, activeExcavations, ifcContent)
 
                     ' Create shape representation
-                    ifcContent.AppendLine($"#{globalEntityId}= IFCSHAPEREPRESENTATION(#{subContextId},'Body','SweptSolid',(#{extrudedGroundSolidId}));")
+                    ' The cuts are boolean differences of two extrusions (CSG); without cuts the body is the plain extrusion.
+                    ifcContent.AppendLine($"#{globalEntityId}= IFCSHAPEREPRESENTATION(#{subContextId},'Body','{If(activeExcavations.Count > 0, "CSG", "SweptSolid")}',(#{extrudedGroundSolidId}));")
                     Dim groundShapeRepresentationId As Integer = globalEntityId : globalEntityId += 1
 
                     ' Create product definition shape
@@ -320,7 +321,7 @@ Partial Module MOD_BIM_JSON_Export
                     entityId += 1
 
                     ' Apply Boolean difference to subtract the excavation void from the current ground solid
-                    output.AppendLine($"#{entityId}= IFCBOOLEANCLIPPINGRESULT(.DIFFERENCE.,#{currentSolidId},#{excavationVoidSolidId});")
+                    output.AppendLine($"#{entityId}= IFCBOOLEANRESULT(.DIFFERENCE.,#{currentSolidId},#{excavationVoidSolidId});")
                     ' Each difference becomes the first operand of the next one, so the cuts form
                     ' a chain in list order (surface, then stage). The last id in the chain is the
                     ' fully excavated ground.
@@ -573,7 +574,7 @@ Partial Module MOD_BIM_JSON_Export
         ''' <summary>
         ''' Export natural ground surface with Boolean clipping approach for excavations
         ''' Creates separate SweptSolidBodies for original ground and each excavation
-        ''' Then references them progressively in IFCBOOLEANCLIPPINGRESULT operations
+        ''' Then references them progressively in IFCBOOLEANRESULT (difference) operations
         ''' </summary>
         Public Shared Function ExportNaturalGroundSurfaceWithBooleanClipping(ByRef P3 As Project3D_Deep, _
                                                                              ByRef globalEntityId As Integer, _
@@ -620,7 +621,8 @@ Partial Module MOD_BIM_JSON_Export
                 Dim finalClippingResultId As Integer = CreateProgressiveBooleanClipping(originalGroundSolidId, excavationSolids, globalEntityId, ifcContent)
 
                 ' Step 4: Create shape representation of the clipping result
-                ifcContent.AppendLine($"#{globalEntityId}= IFCSHAPEREPRESENTATION(#{subContextId},'Body','Clipping',(#{finalClippingResultId}));")
+                ' The excavation cuts are boolean differences of two extrusions, a CSG body.
+                ifcContent.AppendLine($"#{globalEntityId}= IFCSHAPEREPRESENTATION(#{subContextId},'Body','{If(excavationSolids.Count > 0, "CSG", "Clipping")}',(#{finalClippingResultId}));")
                 Dim groundShapeRepresentationId As Integer = globalEntityId
                 ' Here groundGeometryId receives the shape representation id, while the element
                 ' below references the product definition shape.
