@@ -482,7 +482,7 @@ Partial Module MOD_BIM_JSON_Export
             Dim elementAssemblyId As Integer = entityId
             ' The assembly has a placement only, with no shape representation. Its parts carry the
             ' geometry.
-            content.AppendLine($"#{entityId}= IFCELEMENTASSEMBLY('{GenerateIFCGUID()}',#4,'{supportElement.Name}_Assembly','Support Element Tieback Assembly',$,#{assemblyPlacementId},$,$,.NOTDEFINED.);")
+            content.AppendLine($"#{entityId}= IFCELEMENTASSEMBLY('{GenerateIFCGUID()}',#4,'{If(supportElement.Name, "").Replace("'", "''")}_Assembly','Support Element Tieback Assembly',$,#{assemblyPlacementId},$,$,.NOTDEFINED.);")
             entityId += 1
 
             Return elementAssemblyId
@@ -567,7 +567,7 @@ Partial Module MOD_BIM_JSON_Export
             ' Create a tendon
             Dim tendonId As Integer = entityId
             ' Predefined type STRAND marks this as a strand tendon.
-            content.AppendLine($"#{entityId}= IFCTENDON('{GenerateIFCGUID()}',#4,'{supportElement.Name}_Tendon','Support Element Tendon',$,#{tendonPlacementId},#{tendonProductDefID},$,.STRAND.,.NOTDEFINED.);")
+            content.AppendLine($"#{entityId}= IFCTENDON('{GenerateIFCGUID()}',#4,'{If(supportElement.Name, "").Replace("'", "''")}_Tendon','Support Element Tendon',$,#{tendonPlacementId},#{tendonProductDefID},$,.STRAND.,.NOTDEFINED.);")
             entityId += 1
 
             Return tendonId
@@ -649,7 +649,7 @@ Partial Module MOD_BIM_JSON_Export
             ' Create reinforcing bar
             Dim reinforcingBarId As Integer = entityId
             ' The nominal diameter written is the full converted diameter, not the profile radius.
-            content.AppendLine($"#{entityId}= IFCREINFORCINGBAR('{GenerateIFCGUID()}',#4,'{supportElement.Name}_Rebar','Support Element Reinforcing Bar',$,#{rebarPlacementId},#{rebarProductDefID},$,{RebarDstrand.ToString("F6")},.NOTDEFINED.,.NOTDEFINED.);")
+            content.AppendLine($"#{entityId}= IFCREINFORCINGBAR('{GenerateIFCGUID()}',#4,'{If(supportElement.Name, "").Replace("'", "''")}_Rebar','Support Element Reinforcing Bar',$,#{rebarPlacementId},#{rebarProductDefID},$,{RebarDstrand.ToString("F6")},.NOTDEFINED.,.NOTDEFINED.);")
             entityId += 1
 
             Return reinforcingBarId
