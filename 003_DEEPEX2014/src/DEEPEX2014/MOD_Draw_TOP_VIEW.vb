@@ -1632,7 +1632,7 @@ Module MOD_DRAW_TOP_VIEW
                                         Dim MyDet4 As ConcreteDetailedSection = New ConcreteDetailedSection()
                                         MyDet4.SetFromConcreteSection(MyW.Diaphragm(0), 0.0, True, False, True, 0, True, 1, P3.Concrete, P3.RebarSteel, P3.GeneralInfo)
                                         MyDet4.DrawPositionedRebarsRotated(g, MyDet4.MyRB, False, x1, y1, SCLP, SCL, (((-THETA * Math.PI) / 180) + (Math.PI / 2)), Color.Black, P3.GeneralInfo)
-                                        MyDet4.DrawPositionedSteelBeamsRotated(g, MyW.Diaphragm(0), MyW.Diaphragm(0).SteelBMS, False, x1, y1, SCLP, SCL, THETA, P3.GeneralInfo)
+                                        MyDet4.DrawPositionedSteelBeamsRotated(g, MyW.Diaphragm(0), MyW.Diaphragm(0).SteelBMS, False, x1, y1, SCLP, SCL, Mod_Math.RAD(THETA), P3.GeneralInfo)
 
                                     End If
                                 Else
@@ -1655,7 +1655,7 @@ Module MOD_DRAW_TOP_VIEW
                                 Dim MyDet4 As ConcreteDetailedSection = New ConcreteDetailedSection()
                                 MyDet4.SetFromConcreteSection(MyW.SecondaryPile, 0.0, True, False, True, 0, True, 1, P3.Concrete, P3.RebarSteel, P3.GeneralInfo)
                                 MyDet4.DrawPositionedRebarsRotated(g, MyDet4.MyRB, False, x1, y1, SCLP, SCL, (((-THETA * Math.PI) / 180) + (Math.PI / 2)), Color.Black, P3.GeneralInfo)
-                                MyDet4.DrawPositionedSteelBeamsRotated(g, MyW.SecondaryPile, MyW.SecondaryPile.SteelBMS, False, x1, y1, SCLP, SCL, THETA, P3.GeneralInfo)
+                                MyDet4.DrawPositionedSteelBeamsRotated(g, MyW.SecondaryPile, MyW.SecondaryPile.SteelBMS, False, x1, y1, SCLP, SCL, Mod_Math.RAD(THETA), P3.GeneralInfo)
 
                             End If
                         End If
@@ -1691,7 +1691,7 @@ Module MOD_DRAW_TOP_VIEW
                                         Dim MyDet4 As ConcreteDetailedSection = New ConcreteDetailedSection()
                                         MyDet4.SetFromConcreteSection(MyW.Diaphragm(0), 0.0, True, False, True, 0, True, 1, P3.Concrete, P3.RebarSteel, P3.GeneralInfo)
                                         MyDet4.DrawPositionedRebarsRotated(g, MyDet4.MyRB, False, x1, y1, SCLP, SCL, (((-THETA * Math.PI) / 180) + (Math.PI / 2)), Color.Black, P3.GeneralInfo)
-                                        MyDet4.DrawPositionedSteelBeamsRotated(g, MyW.Diaphragm(0), MyW.Diaphragm(0).SteelBMS, False, x1, y1, SCLP, SCL, THETA, P3.GeneralInfo)
+                                        MyDet4.DrawPositionedSteelBeamsRotated(g, MyW.Diaphragm(0), MyW.Diaphragm(0).SteelBMS, False, x1, y1, SCLP, SCL, Mod_Math.RAD(THETA), P3.GeneralInfo)
                                     End If
 
                                 Else
@@ -1904,6 +1904,7 @@ Module MOD_DRAW_TOP_VIEW
                         SYL1(i) = y1 - YL1(i) * SCLP
                         mypath.AddLine(SXL1(i - 1), SYL1(i - 1), SXL1(i), SYL1(i))
                     Next i
+                    mypath.CloseFigure()
 
                     ' Class 48 is filled SaddleBrown, all others DarkOrange.
                     If MyW.WallTypeClassIndex = 48 Then
