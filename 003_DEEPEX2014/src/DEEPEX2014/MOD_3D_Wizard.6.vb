@@ -71,9 +71,9 @@ Partial Module MOD_3D_Wizard
                 SUR_EXC.Zuser(nSTmax) = EL_MIN
             End If
             Dim WSindex As Integer = -1
-            ' Upper-bound index of the design sections existing before this run. It marks the
-            ' first section considered when choosing the active excavation surface.
-            Dim DS_count_initial As Integer = P3.DesignSections.GetUpperBound(0)
+            ' The index the first added design section will take. It marks the first section
+            ' considered when choosing the active excavation surface, so only new sections count.
+            Dim DS_count_initial As Integer = P3.DesignSections.GetUpperBound(0) + 1
             Dim DS_count As Integer = DS_count_initial
             For Each WS As MOD_WallPerimeters.WallSegment In WP.SEGS
                 WSindex += 1
