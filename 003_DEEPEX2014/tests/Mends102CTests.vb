@@ -63,4 +63,25 @@ Public Class Mends102CTests
         Assert.Equal(-150.0, NV(4).X)
     End Sub
 
+    <Fact>
+    Public Sub RectPerimeterUpdateMovesTheVariableNodeItsPointStandsOn()
+        Dim NN As New List(Of NODE), NV As New List(Of NODE_VAR)
+        Dim per As New MOD_Perimeters3D.Perimeter3D(True)
+        For i As Integer = 0 To 3
+            NN.Add(New NODE(True))
+        Next
+        NV.Add(New NODE_VAR(True) With {.Z = {0.0}})
+        ' corner 2 stands on variable node 0, the only one there is
+        per.AddNode(0, NN(0).TAG, False)
+        per.AddNode(1, NN(1).TAG, False)
+        per.AddNode(0, NV(0).TAG, True)
+        per.AddNode(3, NN(3).TAG, False)
+        WizardDeepEX3D.Gen3D_WizardRectPerimeter(per, NN, NV, 0, 0, 5, 10, 5, 0, False)
+        Assert.True(per.IsVAR(2))
+        Assert.Equal(0, per.N1(2))
+        Assert.Equal(10.0, NV(0).X)
+        Assert.Equal(5.0, NV(0).Y)
+        Assert.Equal(0.0, NN(2).X)
+    End Sub
+
 End Class
