@@ -138,7 +138,15 @@ Partial Module MOD_BIM_JSON_Export
                 entityId += 1
 
                 ' Create local placement relative to the wall placement
-                result.AppendLine(($"#{entityId}= IFCLOCALPLACEMENT(#{wallPlacementId},$);"))
+                result.AppendLine($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,0.0));")
+                Dim barOriginId As Integer = entityId
+                entityId += 1
+
+                result.AppendLine($"#{entityId}= IFCAXIS2PLACEMENT3D(#{barOriginId},$,$);")
+                Dim barAxisPlacementId As Integer = entityId
+                entityId += 1
+
+                result.AppendLine($"#{entityId}= IFCLOCALPLACEMENT(#{wallPlacementId},#{barAxisPlacementId});")
                 Dim placementId As Integer = entityId
                 entityId += 1
 
@@ -150,7 +158,7 @@ Partial Module MOD_BIM_JSON_Export
                 Dim barDescription As String = $"{rs.R.Name} D{rs.R.D}mm longitudinal reinforcement bar #{i + 1} of {rs.N}"
                 ' The nominal diameter is written as the unscaled rs.R.D, while the swept radius
                 ' uses the scaled value. The second attribute always references entity #4.
-                result.AppendLine(($"#{entityId}= IFCREINFORCINGBAR('{barGuid}',#4,'{name}','{barDescription}',$,#{placementId},#{pdShapeId},$,'{rs.R.Standard}',{rs.R.D.ToString(CultureInfo.InvariantCulture)});"))
+                result.AppendLine(($"#{entityId}= IFCREINFORCINGBAR('{barGuid}',#4,'{name}','{barDescription}',$,#{placementId},#{pdShapeId},$,'{rs.R.Standard}',{rs.R.D.ToString("F6", CultureInfo.InvariantCulture)},$,$,$,$);"))
 
                 Dim rebarId As Integer = entityId
                 entityId += 1
@@ -312,7 +320,15 @@ Partial Module MOD_BIM_JSON_Export
 
 
                 ' Create local placement relative to the wall segment placement
-                result.AppendLine(($"#{entityId}= IFCLOCALPLACEMENT(#{wallSegmentPlacementId},$);"))
+                result.AppendLine($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,0.0));")
+                Dim barOriginId As Integer = entityId
+                entityId += 1
+
+                result.AppendLine($"#{entityId}= IFCAXIS2PLACEMENT3D(#{barOriginId},$,$);")
+                Dim barAxisPlacementId As Integer = entityId
+                entityId += 1
+
+                result.AppendLine($"#{entityId}= IFCLOCALPLACEMENT(#{wallSegmentPlacementId},#{barAxisPlacementId});")
                 Dim placementId As Integer = entityId
                 entityId += 1
 
@@ -320,7 +336,7 @@ Partial Module MOD_BIM_JSON_Export
                 Dim barGuid As String = GenerateIFCGUID()
                 Dim name As String = $"{location}_Rebar_{setIndex}_{i}_{rs.R.Name}_D{rs.R.D}"
                 Dim barDescription As String = $"{rs.R.Name} D{rs.R.D}mm {location} reinforcement bar #{i + 1} of {rs.N}"
-                result.AppendLine($"#{entityId}= IFCREINFORCINGBAR('{barGuid}',#4,'{name}','{barDescription}',$,#{placementId},#{pdShapeId},$,'{rs.R.Standard}',{rs.R.D});")
+                result.AppendLine($"#{entityId}= IFCREINFORCINGBAR('{barGuid}',#4,'{name}','{barDescription}',$,#{placementId},#{pdShapeId},$,'{rs.R.Standard}',{rs.R.D.ToString("F6", CultureInfo.InvariantCulture)},$,$,$,$);")
                 Dim rebarId As Integer = entityId
                 entityId += 1
 
@@ -428,7 +444,15 @@ Partial Module MOD_BIM_JSON_Export
 
 
                 ' Create local placement - circular tie is already in correct coordinates
-                result.AppendLine(($"#{entityId}= IFCLOCALPLACEMENT(#{wallPlacementId},$);"))
+                result.AppendLine($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,0.0));")
+                Dim barOriginId As Integer = entityId
+                entityId += 1
+
+                result.AppendLine($"#{entityId}= IFCAXIS2PLACEMENT3D(#{barOriginId},$,$);")
+                Dim barAxisPlacementId As Integer = entityId
+                entityId += 1
+
+                result.AppendLine($"#{entityId}= IFCLOCALPLACEMENT(#{wallPlacementId},#{barAxisPlacementId});")
                 Dim placementId As Integer = entityId
                 entityId += 1
 
@@ -436,7 +460,7 @@ Partial Module MOD_BIM_JSON_Export
                 Dim tieGuid As String = GenerateIFCGUID()
                 Dim tieName As String = $"Tie_{i}_{tieRebar.Name}_D{tieRebar.D}"
                 Dim tieDescription As String = $"{tieRebar.Name} D{tieRebar.D}mm tie #{i + 1} at Z={tieElevation.ToString("F3")}m"
-                result.AppendLine(($"#{entityId}= IFCREINFORCINGBAR('{tieGuid}',#4,'{tieName}','{tieDescription}',$,#{placementId},#{pdShapeId},$,'{tieRebar.Standard}',{tieRebar.D});"))
+                result.AppendLine(($"#{entityId}= IFCREINFORCINGBAR('{tieGuid}',#4,'{tieName}','{tieDescription}',$,#{placementId},#{pdShapeId},$,'{tieRebar.Standard}',{tieRebar.D.ToString("F6", CultureInfo.InvariantCulture)},$,$,$,$);"))
                 Dim tieBarId As Integer = entityId
                 entityId += 1
 
