@@ -44,7 +44,8 @@ Public Class Mends102ETests
         Dim m = GetType(MOD_BIM_JSON_Export.ExportDeepEX3DtoJSONBIM).GetMethod("CreateTSectionWallReinforcement", BindingFlags.NonPublic Or BindingFlags.Static)
         Dim args As Object() = {cs, 20, 15, 3.0, New List(Of Integer), 100, MyI}
         Dim text = CStr(m.Invoke(Nothing, args))
-        Dim xs = Regex.Matches(text, "IFCCARTESIANPOINT\(\(([-\d.]+),").Cast(Of Match)().Select(Function(x) Num(x.Groups(1).Value)).Distinct().OrderBy(Function(x) x).ToList()
+        ' the bar tops (z = wall length 3), not the origins of the bars' own placements
+        Dim xs = Regex.Matches(text, "IFCCARTESIANPOINT\(\(([-\d.]+),[-\d.]+,3\.0+\)\)").Cast(Of Match)().Select(Function(x) Num(x.Groups(1).Value)).Distinct().OrderBy(Function(x) x).ToList()
         Assert.Equal({-7.0, 7.0}, xs)
     End Sub
 

@@ -440,7 +440,15 @@ Partial Module MOD_BIM_JSON_Export
                 entityId += 1
 
                 ' Create local placement (identity)
-                sb.AppendLine($"#{entityId}= IFCLOCALPLACEMENT(#{wallPlacementId},$);")
+                sb.AppendLine($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,0.0));")
+                Dim barOriginId As Integer = entityId
+                entityId += 1
+
+                sb.AppendLine($"#{entityId}= IFCAXIS2PLACEMENT3D(#{barOriginId},$,$);")
+                Dim barAxisPlacementId As Integer = entityId
+                entityId += 1
+
+                sb.AppendLine($"#{entityId}= IFCLOCALPLACEMENT(#{wallPlacementId},#{barAxisPlacementId});")
                 ' The placement has no relative offset, so bar coordinates are in the wall
                 ' placement's frame.
                 Dim placementId As Integer = entityId
@@ -451,7 +459,7 @@ Partial Module MOD_BIM_JSON_Export
                 Dim rebarName As String = $"CoordRebar_{setIndex}_{i}_{rb.Name}_D{rb.D}"
                 Dim description As String = $"{rb.Name} D{rb.D}mm coordinate-based reinforcement bar #{i + 1} of {nBARS}"
 
-                sb.AppendLine($"#{entityId}= IFCREINFORCINGBAR('{guid}',#4,'{rebarName}','{description}',$,#{placementId},#{productDefId},$,'{rb.Standard}',{rb.D.ToString(CultureInfo.InvariantCulture)});")
+                sb.AppendLine($"#{entityId}= IFCREINFORCINGBAR('{guid}',#4,'{rebarName}','{description}',$,#{placementId},#{productDefId},$,'{rb.Standard}',{rb.D.ToString("F6", CultureInfo.InvariantCulture)},$,$,$,$);")
                 Dim rebarEntityId As Integer = entityId
                 entityId += 1
 
@@ -585,7 +593,15 @@ Partial Module MOD_BIM_JSON_Export
                 entityId += 1
 
                 ' Create local placement (identity)
-                sb.AppendLine($"#{entityId}= IFCLOCALPLACEMENT(#{wallPlacementId},$);")
+                sb.AppendLine($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,0.0));")
+                Dim barOriginId As Integer = entityId
+                entityId += 1
+
+                sb.AppendLine($"#{entityId}= IFCAXIS2PLACEMENT3D(#{barOriginId},$,$);")
+                Dim barAxisPlacementId As Integer = entityId
+                entityId += 1
+
+                sb.AppendLine($"#{entityId}= IFCLOCALPLACEMENT(#{wallPlacementId},#{barAxisPlacementId});")
                 Dim placementId As Integer = entityId
                 entityId += 1
 
@@ -596,7 +612,7 @@ Partial Module MOD_BIM_JSON_Export
                 Dim rebarName As String = $"LayerRebar_{layerIndex}_{i}_{layer.R.Name}_D{layer.R.D}"
                 Dim description As String = $"{layer.R.Name} D{layer.R.D}mm layer reinforcement bar #{i + 1} of {layer.nBars}"
 
-                sb.AppendLine($"#{entityId}= IFCREINFORCINGBAR('{guid}',#4,'{rebarName}','{description}',$,#{placementId},#{productDefId},$,'{layer.R.Standard}',{layer.R.D.ToString(CultureInfo.InvariantCulture)});")
+                sb.AppendLine($"#{entityId}= IFCREINFORCINGBAR('{guid}',#4,'{rebarName}','{description}',$,#{placementId},#{productDefId},$,'{layer.R.Standard}',{layer.R.D.ToString("F6", CultureInfo.InvariantCulture)},$,$,$,$);")
                 Dim rebarEntityId As Integer = entityId
                 entityId += 1
 
