@@ -517,7 +517,7 @@ Partial Module MOD_BIM_JSON_Export
             ' The reinforcement flag only changes the description text written into the beam type.
             Dim profileDescription As String = If(hasReinforcement, "Reinforced Concrete Component", "Plain Concrete Component")
 
-            contentStorage.AppendLine($"#{entityId}= IFCBEAMTYPE('{elementGuid}',#4,'{componentDES}','{profileDescription}',$,$,$,$,$,.BEAM.);")
+            contentStorage.AppendLine($"#{entityId}= IFCBEAMTYPE('{elementGuid}',#4,'{componentDES?.Replace("'", "''")}','{profileDescription}',$,$,$,$,$,.BEAM.);")
 
             Dim concreteId As Integer = entityId
             entityId += 1
@@ -538,7 +538,7 @@ Partial Module MOD_BIM_JSON_Export
             Dim componentDES As String = t.Name
             Dim profileDescription As String = "Timber Pile Component"
 
-            contentStorage.AppendLine($"#{entityId}= IFCBEAMTYPE('{elementGuid}',#4,'{componentDES}','{profileDescription}',$,$,$,$,$,.BEAM.);")
+            contentStorage.AppendLine($"#{entityId}= IFCBEAMTYPE('{elementGuid}',#4,'{componentDES?.Replace("'", "''")}','{profileDescription}',$,$,$,$,$,.BEAM.);")
 
             Dim timberId As Integer = entityId
             entityId += 1
