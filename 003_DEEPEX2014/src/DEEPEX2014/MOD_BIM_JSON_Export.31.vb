@@ -482,7 +482,7 @@ Partial Module MOD_BIM_JSON_Export
             Dim elementAssemblyId As Integer = entityId
             ' The assembly has a placement only, with no shape representation. Its parts carry the
             ' geometry.
-            content.AppendLine($"#{entityId}= IFCELEMENTASSEMBLY('{GenerateIFCGUID()}',#4,'{If(supportElement.Name, "").Replace("'", "''")}_Assembly','Support Element Tieback Assembly',$,#{assemblyPlacementId},$,$,.NOTDEFINED.);")
+            content.AppendLine($"#{entityId}= IFCELEMENTASSEMBLY('{GenerateIFCGUID()}',#4,'{If(supportElement.Name, "").Replace("'", "''")}_Assembly','Support Element Tieback Assembly',$,#{assemblyPlacementId},$,$,$,.NOTDEFINED.);")
             entityId += 1
 
             Return elementAssemblyId
@@ -649,7 +649,7 @@ Partial Module MOD_BIM_JSON_Export
             ' Create reinforcing bar
             Dim reinforcingBarId As Integer = entityId
             ' The nominal diameter written is the full converted diameter, not the profile radius.
-            content.AppendLine($"#{entityId}= IFCREINFORCINGBAR('{GenerateIFCGUID()}',#4,'{If(supportElement.Name, "").Replace("'", "''")}_Rebar','Support Element Reinforcing Bar',$,#{rebarPlacementId},#{rebarProductDefID},$,{RebarDstrand.ToString("F6")},.NOTDEFINED.,.NOTDEFINED.);")
+            content.AppendLine($"#{entityId}= IFCREINFORCINGBAR('{GenerateIFCGUID()}',#4,'{If(supportElement.Name, "").Replace("'", "''")}_Rebar','Support Element Reinforcing Bar',$,#{rebarPlacementId},#{rebarProductDefID},$,$,{RebarDstrand.ToString("F6")},$,$,.NOTDEFINED.,$);")
             entityId += 1
 
             Return reinforcingBarId
