@@ -91,7 +91,7 @@ Partial Module MOD_BIM_JSON_Export
                     ' continues from here. For example, sections #101 and #102 on steel index 2
                     ' produce one relation listing (#101,#102).
                     content.AppendLine(String.Format("#{0}= IFCRELASSOCIATESMATERIAL('{1}',#4,'Wall Section Steel Material Association','{2} steel for wall sections',({3}),#{4});",
-                                                     entityId, GenerateIFCGUID(), gradeName, wallSectionRefs, materialAssoc.MaterialId))
+                                                     entityId, GenerateIFCGUID(), gradeName?.Replace("'", "''"), wallSectionRefs, materialAssoc.MaterialId))
                     entityId += 1
                 End If
             Next
@@ -120,7 +120,7 @@ Partial Module MOD_BIM_JSON_Export
                     Dim gradeName As String = If(P3.Concrete IsNot Nothing AndAlso concreteMatIdx < P3.Concrete.Length, P3.Concrete(concreteMatIdx).Name, "Concrete")
 
                     content.AppendLine(String.Format("#{0}= IFCRELASSOCIATESMATERIAL('{1}',#4,'Wall Section Concrete Material Association','{2} concrete for wall sections',({3}),#{4});",
-                                                     entityId, GenerateIFCGUID(), gradeName, wallSectionRefs, materialAssoc.MaterialId))
+                                                     entityId, GenerateIFCGUID(), gradeName?.Replace("'", "''"), wallSectionRefs, materialAssoc.MaterialId))
                     entityId += 1
                 End If
             Next
@@ -148,7 +148,7 @@ Partial Module MOD_BIM_JSON_Export
                     Dim gradeName As String = If(P3.Timber IsNot Nothing AndAlso timberMatIdx < P3.Timber.Length, P3.Timber(timberMatIdx).Name, "Timber")
 
                     content.AppendLine(String.Format("#{0}= IFCRELASSOCIATESMATERIAL('{1}',#4,'Wall Section Timber Material Association','{2} timber for wall sections',({3}),#{4});",
-                                                     entityId, GenerateIFCGUID(), gradeName, wallSectionRefs, materialAssoc.MaterialId))
+                                                     entityId, GenerateIFCGUID(), gradeName?.Replace("'", "''"), wallSectionRefs, materialAssoc.MaterialId))
                     entityId += 1
                 End If
             Next
