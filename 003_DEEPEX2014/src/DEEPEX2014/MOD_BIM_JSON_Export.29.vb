@@ -77,7 +77,7 @@ Partial Module MOD_BIM_JSON_Export
                     ' Every relation here points at #4, so that entity must already exist in the
                     ' file. Each material group becomes one IFCRELASSOCIATESMATERIAL that lists
                     ' all of its items.
-                    sb.AppendLine($"#{entityId}= IFCRELASSOCIATESMATERIAL('{GenerateIFCGUID()}',#4,'Lagging Steel Material Association','{steelMaterialName} steel for lagging',({laggingList}),#{steelMaterialId});")
+                    sb.AppendLine($"#{entityId}= IFCRELASSOCIATESMATERIAL('{GenerateIFCGUID()}',#4,'Lagging Steel Material Association','{steelMaterialName?.Replace("'", "''")} steel for lagging',({laggingList}),#{steelMaterialId});")
 
                     ' entityId advances only when a line is written, so the ids handed out stay
                     ' contiguous.
@@ -119,7 +119,7 @@ Partial Module MOD_BIM_JSON_Export
                     ' out of range.
                     Dim concreteMaterialName As String = If(P3.Concrete IsNot Nothing AndAlso concreteIndex < P3.Concrete.Length, P3.Concrete(concreteIndex).Name, "Concrete")
 
-                    sb.AppendLine($"#{entityId}= IFCRELASSOCIATESMATERIAL('{GenerateIFCGUID()}',#4,'Lagging Concrete Material Association','{concreteMaterialName} concrete for lagging',({laggingList}),#{concreteMaterialId});")
+                    sb.AppendLine($"#{entityId}= IFCRELASSOCIATESMATERIAL('{GenerateIFCGUID()}',#4,'Lagging Concrete Material Association','{concreteMaterialName?.Replace("'", "''")} concrete for lagging',({laggingList}),#{concreteMaterialId});")
 
                     entityId += 1
                 End If
@@ -159,7 +159,7 @@ Partial Module MOD_BIM_JSON_Export
                     ' out of range.
                     Dim timberMaterialName As String = If(P3.Timber IsNot Nothing AndAlso timberIndex < P3.Timber.Length, P3.Timber(timberIndex).Name, "Timber")
 
-                    sb.AppendLine($"#{entityId}= IFCRELASSOCIATESMATERIAL('{GenerateIFCGUID()}',#4,'Lagging Timber Material Association','{timberMaterialName} timber for lagging',({laggingList}),#{timberMaterialId});")
+                    sb.AppendLine($"#{entityId}= IFCRELASSOCIATESMATERIAL('{GenerateIFCGUID()}',#4,'Lagging Timber Material Association','{timberMaterialName?.Replace("'", "''")} timber for lagging',({laggingList}),#{timberMaterialId});")
 
                     entityId += 1
                 End If
