@@ -796,7 +796,7 @@ Partial Module MOD_BIM_JSON_Export
                     Dim steelName As String = If(P3.Steel IsNot Nothing AndAlso materialIndex < P3.Steel.Length, P3.Steel(materialIndex).Name, "Steel")
 
                     ' Create one IFCRELASSOCIATESMATERIAL for this material with all its struts
-                    content.AppendLine($"#{entityId}= IFCRELASSOCIATESMATERIAL('{GenerateIFCGUID()}',#4,'Strut Material Association','{steelName} steel for struts',({strutObjects}),#{materialInfo.MaterialId});")
+                    content.AppendLine($"#{entityId}= IFCRELASSOCIATESMATERIAL('{GenerateIFCGUID()}',#4,'Strut Material Association','{steelName?.Replace("'", "''")} steel for struts',({strutObjects}),#{materialInfo.MaterialId});")
                     ' Each material consumes two ids, one per relation.
                     entityId += 1
 
