@@ -132,7 +132,11 @@ Partial Module MOD_BIM_JSON_Export
             entityId += 1
 
             ' Create local placement (relative to building storey)
-            result.AppendLine($"#{entityId}= IFCLOCALPLACEMENT(#{storeyPlacementId},$);")
+            result.AppendLine($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,0.0));")
+            Dim slabPlacementOriginId As Integer = entityId : entityId += 1
+            result.AppendLine($"#{entityId}= IFCAXIS2PLACEMENT3D(#{slabPlacementOriginId},$,$);")
+            Dim slabPlacementAxisId As Integer = entityId : entityId += 1
+            result.AppendLine($"#{entityId}= IFCLOCALPLACEMENT(#{storeyPlacementId},#{slabPlacementAxisId});")
             Dim slabPlacementId As Integer = entityId
             entityId += 1
 
