@@ -62,7 +62,11 @@ Partial Module MOD_BIM_JSON_Export
                 globalEntityId += 1
 
                 ' Step 6: Create local placement
-                output.AppendLine($"#{globalEntityId}= IFCLOCALPLACEMENT(#{storeyPlacementId},$);")
+                output.AppendLine($"#{globalEntityId}= IFCCARTESIANPOINT((0.0,0.0,0.0));")
+                Dim groundPlacementOriginId As Integer = globalEntityId : globalEntityId += 1
+                output.AppendLine($"#{globalEntityId}= IFCAXIS2PLACEMENT3D(#{groundPlacementOriginId},$,$);")
+                Dim groundPlacementAxisId As Integer = globalEntityId : globalEntityId += 1
+                output.AppendLine($"#{globalEntityId}= IFCLOCALPLACEMENT(#{storeyPlacementId},#{groundPlacementAxisId});")
                 Dim groundPlacementId As Integer = globalEntityId
                 globalEntityId += 1
 
@@ -166,7 +170,11 @@ Partial Module MOD_BIM_JSON_Export
                                 Dim productShapeId As Integer = globalEntityId
                                 globalEntityId += 1
 
-                                output.AppendLine($"#{globalEntityId}= IFCLOCALPLACEMENT(#{storeyPlacementId},$);")
+                                output.AppendLine($"#{globalEntityId}= IFCCARTESIANPOINT((0.0,0.0,0.0));")
+                                Dim placementOriginId As Integer = globalEntityId : globalEntityId += 1
+                                output.AppendLine($"#{globalEntityId}= IFCAXIS2PLACEMENT3D(#{placementOriginId},$,$);")
+                                Dim placementAxisId As Integer = globalEntityId : globalEntityId += 1
+                                output.AppendLine($"#{globalEntityId}= IFCLOCALPLACEMENT(#{storeyPlacementId},#{placementAxisId});")
                                 Dim placementId As Integer = globalEntityId
                                 globalEntityId += 1
 
