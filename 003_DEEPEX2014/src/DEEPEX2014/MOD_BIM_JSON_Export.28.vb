@@ -432,8 +432,12 @@ Partial Module MOD_BIM_JSON_Export
 
 
             ' 9. Create IfcLocalPlacement
-            output.AppendLine(String.Format("#{0}= IFCLOCALPLACEMENT(#{1},$);",
-                entityId, wallSegmentPlacementId))
+            output.AppendLine($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,0.0));")
+            Dim placementReferenceOriginId As Integer = entityId : entityId += 1
+            output.AppendLine($"#{entityId}= IFCAXIS2PLACEMENT3D(#{placementReferenceOriginId},$,$);")
+            Dim placementReferenceAxisId As Integer = entityId : entityId += 1
+            output.AppendLine(String.Format("#{0}= IFCLOCALPLACEMENT(#{1},#{2});",
+                entityId, wallSegmentPlacementId, placementReferenceAxisId))
             Dim placementReference As Integer = entityId
             entityId += 1
 
@@ -557,8 +561,12 @@ Partial Module MOD_BIM_JSON_Export
 
 
             ' 8. Create IfcLocalPlacement
-            output.AppendLine(String.Format("#{0}= IFCLOCALPLACEMENT(#{1},$);",
-                entityId, wallSegmentPlacementId))
+            output.AppendLine($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,0.0));")
+            Dim placementReferenceOriginId As Integer = entityId : entityId += 1
+            output.AppendLine($"#{entityId}= IFCAXIS2PLACEMENT3D(#{placementReferenceOriginId},$,$);")
+            Dim placementReferenceAxisId As Integer = entityId : entityId += 1
+            output.AppendLine(String.Format("#{0}= IFCLOCALPLACEMENT(#{1},#{2});",
+                entityId, wallSegmentPlacementId, placementReferenceAxisId))
             Dim placementReference As Integer = entityId
             entityId += 1
 
