@@ -100,7 +100,7 @@ Partial Module MOD_BIM_JSON_Export
 
             ' XDim is the width and YDim is the height, so the width lies along the profile X
             ' axis.
-            content.AppendLine($"#{entityId}= IFCRECTANGLEPROFILEDEF(.AREA.,'{concreteSection.Name}',#{axis2DId},{beamWidth.ToString("F6")},{beamHeight.ToString("F6")});")
+            content.AppendLine($"#{entityId}= IFCRECTANGLEPROFILEDEF(.AREA.,'{concreteSection.Name?.Replace("'", "''")}',#{axis2DId},{beamWidth.ToString("F6")},{beamHeight.ToString("F6")});")
             ' Profile ID is entityId - 1 (this entity)
             entityId += 1
         End Sub
@@ -213,7 +213,7 @@ Partial Module MOD_BIM_JSON_Export
             End If
 
             ' Create arbitrary closed profile def for T-beam
-            content.AppendLine($"#{entityId}= IFCARBITRARYCLOSEDPROFILEDEF(.AREA.,'{concreteSection.Name}',#{ polylineId });")
+            content.AppendLine($"#{entityId}= IFCARBITRARYCLOSEDPROFILEDEF(.AREA.,'{concreteSection.Name?.Replace("'", "''")}',#{ polylineId });")
             entityId += 1
 
         End Sub
@@ -477,7 +477,7 @@ Partial Module MOD_BIM_JSON_Export
 
             ' Create IFC concrete strut (IfcBeam)
             Dim strutGUID As String = GenerateIFCGUID()
-            content.AppendLine($"#{entityId}= IFCBEAM('{strutGUID}',#4,'{concreteSection.Name}','DeepEX Concrete Strut',$,#{concreteStrutPlacementId},#{concreteStrutProdDefShapeId},'Tag',$);")
+            content.AppendLine($"#{entityId}= IFCBEAM('{strutGUID}',#4,'{concreteSection.Name?.Replace("'", "''")}','DeepEX Concrete Strut',$,#{concreteStrutPlacementId},#{concreteStrutProdDefShapeId},'Tag',$);")
             ' strutId is returned through ByRef and may later be replaced by the assembly id.
             strutId = entityId
             entityId += 1
@@ -517,7 +517,7 @@ Partial Module MOD_BIM_JSON_Export
 
                         ' The assembly carries no placement or representation of its own, so its
                         ' geometry comes only from its parts.
-                        content.AppendLine($"#{entityId}= IFCELEMENTASSEMBLY('{assemblyGUID}',#4,'Reinforced Concrete Strut','DeepEX reinforced concrete strut assembly',$,$,$,$,.NOTDEFINED.);")
+                        content.AppendLine($"#{entityId}= IFCELEMENTASSEMBLY('{assemblyGUID}',#4,'Reinforced Concrete Strut','DeepEX reinforced concrete strut assembly',$,$,$,$,.NOTDEFINED.,.NOTDEFINED.);")
                         Dim assemblyId As Integer = entityId : entityId += 1
 
                         ' Create list of all elements to aggregate into the assembly
