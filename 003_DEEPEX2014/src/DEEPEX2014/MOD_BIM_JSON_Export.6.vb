@@ -23,7 +23,7 @@ Partial Module MOD_BIM_JSON_Export
             Dim propIds As New List(Of Integer)
 
             ' Create simple text properties for at-a-glance viewing
-            sb.AppendLine($"#{entityId}= IFCPROPERTYSINGLEVALUE('ReinforcementIsDefined',$,IFCBOOLEAN({concreteSection.ReinforcementIsDefined.ToString().ToUpper()}),$);")
+            sb.AppendLine($"#{entityId}= IFCPROPERTYSINGLEVALUE('ReinforcementIsDefined',$,IFCBOOLEAN({If(concreteSection.ReinforcementIsDefined, ".T.", ".F.")}),$);")
             propIds.Add(entityId)
             entityId += 1
 
@@ -428,7 +428,7 @@ Partial Module MOD_BIM_JSON_Export
                 Dim rebarDescription As String = $"{rs.R.Name} D{rs.R.D}mm {location} reinforcement bar #{barIdx + 1} of {rs.N}"
                 ' The diameter written here, and the "mm" in the description, use rs.R.D without
                 ' the cvg conversion. Only the swept radius is converted.
-                sb.AppendLine($"#{entityId}= IFCREINFORCINGBAR('{rebarGuid}',#4,'{rebarName}','{rebarDescription}',$,#{placementId},#{productShapeId},$,'{rs.R.Standard}',{rs.R.D});")
+                sb.AppendLine($"#{entityId}= IFCREINFORCINGBAR('{rebarGuid}',#4,'{rebarName}','{rebarDescription}',$,#{placementId},#{productShapeId},$,'{rs.R.Standard}',{rs.R.D.ToString("F6", System.Globalization.CultureInfo.InvariantCulture)},$,$,$,$);")
                 Dim barId As Integer = entityId
                 entityId += 1
 
