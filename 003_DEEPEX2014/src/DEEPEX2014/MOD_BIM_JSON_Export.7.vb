@@ -14,7 +14,7 @@ Partial Module MOD_BIM_JSON_Export
 
         ''' <summary>
         ''' Writes one IFCSTRUCTURALMEMBER per bar in rs, each swept along the strut's local Z axis
-        ''' and placed relative to strutPlacementId. Each bar uses 17 entity ids: 9 here and 8 in
+        ''' and placed relative to strutPlacementId. Each bar uses 19 entity ids: 11 here and 8 in
         ''' the property set. The ids are written in order, and entityId is left at the next free id
         ''' for the caller. sectionHeight, sectionWidth, clearance, strutLength and the offsets are
         ''' used as given, so they must be in the same unit as the radius, which is metres. If rs.N
@@ -184,7 +184,11 @@ Partial Module MOD_BIM_JSON_Export
                 Dim rebarProductDefShapeId As Integer = entityId : entityId += 1
 
                 ' Create placement
-                result.AppendLine($"#{entityId}= IFCLOCALPLACEMENT(#{strutPlacementId},$);")
+                result.AppendLine($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,0.0));")
+                Dim rebarOriginId As Integer = entityId : entityId += 1
+                result.AppendLine($"#{entityId}= IFCAXIS2PLACEMENT3D(#{rebarOriginId},$,$);")
+                Dim rebarAxisPlacementId As Integer = entityId : entityId += 1
+                result.AppendLine($"#{entityId}= IFCLOCALPLACEMENT(#{strutPlacementId},#{rebarAxisPlacementId});")
                 Dim rebarPlacementId As Integer = entityId : entityId += 1
 
                 ' Create structural member representation for rebar
@@ -608,7 +612,7 @@ Partial Module MOD_BIM_JSON_Export
                     Dim connectorIds = String.Join(",", connectorsOfThisType.Select(Function(c) $"#{c.ConnectorId}"))
                     Dim steelName As String = If(P3.Steel IsNot Nothing AndAlso steelMatIndex < P3.Steel.Length, P3.Steel(steelMatIndex).Name, "Steel")
 
-                    result.AppendLine($"#{entityId}= IFCRELASSOCIATESMATERIAL('{GenerateIFCGUID()}',#4,'Connector Material Association','{steelName} steel for connectors',({connectorIds}),#{steelMaterialInfo.MaterialId});")
+                    result.AppendLine($"#{entityId}= IFCRELASSOCIATESMATERIAL('{GenerateIFCGUID()}',#4,'Connector Material Association','{steelName?.Replace("'", "''")} steel for connectors',({connectorIds}),#{steelMaterialInfo.MaterialId});")
                     entityId += 1
 
                     ' Create property association (steel to all connectors of this type)
