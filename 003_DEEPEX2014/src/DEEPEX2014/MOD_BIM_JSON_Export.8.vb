@@ -433,7 +433,7 @@ Partial Module MOD_BIM_JSON_Export
             ' Create aggregation assembly for strut and connections if we have more than just the main strut
             If assemblyElementIds.Count > 1 Then
                 Dim strutAssemblyGUID As String = GenerateIFCGUID()
-                sb.AppendLine(String.Format("#{0}= IFCELEMENTASSEMBLY('{1}',#4,'Strut with Connections','DeepEX strut with connection assemblies',$,$,$,$,.NOTDEFINED.);",
+                sb.AppendLine(String.Format("#{0}= IFCELEMENTASSEMBLY('{1}',#4,'Strut with Connections','DeepEX strut with connection assemblies',$,$,$,$,.NOTDEFINED.,.NOTDEFINED.);",
                                       EntityID, strutAssemblyGUID))
                 Dim strutAssemblyId As Integer = EntityID
                 EntityID += 1
@@ -635,7 +635,7 @@ Partial Module MOD_BIM_JSON_Export
             If connectionElementIds.Count > 1 Then
                 Dim assemblyName As String = If(isStartConnection, "Start", "End")
                 Dim connectionAssemblyGUID As String = GenerateIFCGUID()
-                sb.AppendLine(String.Format("#{0}= IFCELEMENTASSEMBLY('{1}',#4,'{2} Connection','DeepEX strut {3} connection',$,$,$,$,.NOTDEFINED.);",
+                sb.AppendLine(String.Format("#{0}= IFCELEMENTASSEMBLY('{1}',#4,'{2} Connection','DeepEX strut {3} connection',$,$,$,$,.NOTDEFINED.,.NOTDEFINED.);",
                                        entityId, connectionAssemblyGUID, assemblyName, assemblyName.ToLower()))
                 Dim connectionAssemblyId As Integer = entityId
                 entityId += 1
@@ -710,7 +710,7 @@ Partial Module MOD_BIM_JSON_Export
             If connectionElementIds.Count > 1 Then
                 Dim assemblyName As String = If(isStartConnection, "Start", "End")
                 Dim connectionAssemblyGUID As String = GenerateIFCGUID()
-                sb.AppendLine(String.Format("#{0}= IFCELEMENTASSEMBLY('{1}',#4,'{2} Connection','DeepEX strut {3} connection',$,$,$,$,.NOTDEFINED.);",
+                sb.AppendLine(String.Format("#{0}= IFCELEMENTASSEMBLY('{1}',#4,'{2} Connection','DeepEX strut {3} connection',$,$,$,$,.NOTDEFINED.,.NOTDEFINED.);",
                                           entityId, connectionAssemblyGUID, assemblyName, assemblyName.ToLower()))
                 Dim connectionAssemblyId As Integer = entityId
                 entityId += 1
