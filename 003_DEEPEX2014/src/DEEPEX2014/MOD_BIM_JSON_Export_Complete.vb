@@ -33,7 +33,7 @@ Partial Module MOD_BIM_JSON_Export
             propertyIds.Add(entityId)
             entityId += 1
 
-            props.AppendLine($"#{entityId}= IFCPROPERTYSINGLEVALUE('WallSectionName',$,IFCTEXT('{wallSection.Name}'),$);")
+            props.AppendLine($"#{entityId}= IFCPROPERTYSINGLEVALUE('WallSectionName',$,IFCTEXT('{wallSection.Name?.Replace("'", "''")}'),$);")
             propertyIds.Add(entityId)
             entityId += 1
 
@@ -364,7 +364,7 @@ Partial Module MOD_BIM_JSON_Export
             propertyIds.Add(entityId)
             entityId += 1
 
-            props.AppendLine($"#{entityId}= IFCPROPERTYSINGLEVALUE('WallSectionName',$,IFCTEXT('{wallSection.Name}'),$);")
+            props.AppendLine($"#{entityId}= IFCPROPERTYSINGLEVALUE('WallSectionName',$,IFCTEXT('{wallSection.Name?.Replace("'", "''")}'),$);")
             propertyIds.Add(entityId)
             entityId += 1
 
@@ -425,7 +425,7 @@ Partial Module MOD_BIM_JSON_Export
 
             '' Create IfcWallType for the concrete panel (reusable type)
             Dim typeGuid As String = GenerateIFCGUID()
-            Dim typeName As String = $"SPTC_Concrete_{c.Name}"
+            Dim typeName As String = $"SPTC_Concrete_{c.Name?.Replace("'", "''")}"
             Dim typeDescription As String = "SPTC Tremied Concrete Panel Type"
 
             contentStorage.AppendLine($"#{entityId}= IFCWALLTYPE('{typeGuid}',#4,'{typeName}','{typeDescription}',$,$,$,$,$,.STANDARD.);")
