@@ -251,7 +251,7 @@ Partial Module MOD_BIM_JSON_Export
             entityId += 1
             ' Create the waler element
             Dim walerGuid = GenerateIFCGUID()
-            result.AppendLine($"#{entityId}= IFCBEAM('{walerGuid}',#4,'{concreteSection.Name}','RenveVo Concrete Waler',$,#{placement2ndLevelId},#{productDefId},'Tag',$);")
+            result.AppendLine($"#{entityId}= IFCBEAM('{walerGuid}',#4,'{concreteSection.Name?.Replace("'", "''")}','RenveVo Concrete Waler',$,#{placement2ndLevelId},#{productDefId},'Tag',$);")
             walerId = entityId
             entityId += 1
 
@@ -290,7 +290,7 @@ Partial Module MOD_BIM_JSON_Export
                     If rebarIds.Count > 0 Then
 
                         Dim walerAssemblyGuid = GenerateIFCGUID()
-                        result.AppendLine($"#{entityId}= IFCELEMENTASSEMBLY('{walerAssemblyGuid}',#4,'Reinforced Concrete Waler','RenveVo reinforced concrete waler assembly',$,$,$,$,.NOTDEFINED.);")
+                        result.AppendLine($"#{entityId}= IFCELEMENTASSEMBLY('{walerAssemblyGuid}',#4,'Reinforced Concrete Waler','RenveVo reinforced concrete waler assembly',$,$,$,$,.NOTDEFINED.,.NOTDEFINED.);")
                         Dim walerAssemblyId = entityId
                         entityId += 1
                         Dim allAssemblyElements As New List(Of Integer)()
@@ -456,7 +456,13 @@ Partial Module MOD_BIM_JSON_Export
                 entityId += 1
 
                 ' Create local placement for the bar (in waler local coordinates)
-                content.AppendLine($"#{entityId}= IFCLOCALPLACEMENT(#{walerPlacementId},$);")
+                content.AppendLine($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,0.0));")
+                Dim barOriginId = entityId
+                entityId += 1
+                content.AppendLine($"#{entityId}= IFCAXIS2PLACEMENT3D(#{barOriginId},$,$);")
+                Dim barAxisPlacementId = entityId
+                entityId += 1
+                content.AppendLine($"#{entityId}= IFCLOCALPLACEMENT(#{walerPlacementId},#{barAxisPlacementId});")
                 Dim barPlacementId = entityId
                 entityId += 1
 
@@ -464,7 +470,7 @@ Partial Module MOD_BIM_JSON_Export
                 Dim barElementGuid = GenerateIFCGUID()
                 Dim barName = $"Waler_{location}_Rebar_{setIndex}_{barIndex}_{rs.R.Name}_D{rs.R.D}"
                 Dim barDescription = $"{rs.R.Name} D{rs.R.D}mm {location} reinforcement bar #{barIndex + 1} of {rs.N} in waler"
-                content.AppendLine($"#{entityId}= IFCREINFORCINGBAR('{barElementGuid}',#4,'{barName}','{barDescription}',$,#{barPlacementId},#{barProductDefId},$,'{rs.R.Standard}',{rs.R.D});")
+                content.AppendLine($"#{entityId}= IFCREINFORCINGBAR('{barElementGuid}',#4,'{barName}','{barDescription}',$,#{barPlacementId},#{barProductDefId},$,'{rs.R.Standard}',{rs.R.D.ToString("F6", System.Globalization.CultureInfo.InvariantCulture)},$,$,$,$);")
                 Dim barElementId = entityId
                 entityId += 1
 
@@ -649,7 +655,7 @@ Partial Module MOD_BIM_JSON_Export
             entityId += 1
 
             ' XDim takes the value from b and YDim the value from D.
-            content.AppendLine($"#{entityId}= IFCRECTANGLEPROFILEDEF(.AREA.,'{mySection.Name}',#{placementId},{Depth.ToString("F6")},{Width.ToString("F6")});")
+            content.AppendLine($"#{entityId}= IFCRECTANGLEPROFILEDEF(.AREA.,'{mySection.Name?.Replace("'", "''")}',#{placementId},{Depth.ToString("F6")},{Width.ToString("F6")});")
             entityId += 1
 
 
@@ -677,7 +683,7 @@ Partial Module MOD_BIM_JSON_Export
             Dim placementId = entityId
             entityId += 1
 
-            content.AppendLine($"#{entityId}= IFCCIRCLEPROFILEDEF(.AREA.,'{mySection.Name}',#{placementId},{radius.ToString("F6")});")
+            content.AppendLine($"#{entityId}= IFCCIRCLEPROFILEDEF(.AREA.,'{mySection.Name?.Replace("'", "''")}',#{placementId},{radius.ToString("F6")});")
             entityId += 1
 
         End Sub
