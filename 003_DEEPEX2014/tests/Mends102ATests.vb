@@ -44,4 +44,16 @@ Public Class Mends102ATests
         Assert.Equal(8, S.GetFHWADistrict(MOD_3D_Project.USAstate.UsaStateCode_SD))
     End Sub
 
+    <Fact>
+    Public Sub AnchorPickWithNoAnchorInViewGivesAnEmptyList()
+        ' the project has an anchor but none is in the visible list; the selection's Clone takes
+        ' the result, so it must be a list and not Nothing
+        Dim P3 As New MOD_3D_Project.Project3D_Deep
+        P3.Anchors3D.Add(New MOD_Anchors3D.Anchor3D With {.IsActive = {True}})
+        Dim changed As Boolean
+        Dim L = P3.DetectAnchor3D(P3.Anchors3D, 0, 0, changed, False, 0, -1, True)
+        Assert.NotNull(L)
+        Assert.Empty(L)
+    End Sub
+
 End Class

@@ -402,7 +402,9 @@ ExitTheSub:
 
                         Dim ts1 As MOD_Anchors3D.Anchor3D
                         upd = Anchors3DVisible.Count - 1
-                        If upd < 0 Then Exit Function
+                        ' An empty visible list returns the empty list, as an empty STR does: the
+                        ' selection's Clone cannot take Nothing for the anchors.
+                        If upd < 0 Then GoTo ExitTheSub
                         ReDim RedrawArr(upd)
 
                         For vx = 0 To Anchors3DVisible.Count - 1
