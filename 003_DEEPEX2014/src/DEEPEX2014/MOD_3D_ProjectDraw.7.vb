@@ -184,7 +184,6 @@ Namespace DEEPEX2014
                                                 IENDS = Math.Min(IENDS, M)
                                             End If
                                         Else
-                                            If SPi_id >= 0 Then s = DS(DSi_id).Supports(SPi_id).S
                                             Key3 = 0
                                             IENDS = 0
                                         End If
@@ -254,7 +253,6 @@ Namespace DEEPEX2014
                                                         IENDS = Math.Min(IENDS, M)
                                                     End If
                                                 Else
-                                                    If SPi_id >= 0 Then s = DS(DSi_id).Supports(SPi_id).S
                                                     Key3 = 0
                                                     IENDS = 0
                                                 End If
