@@ -361,7 +361,7 @@ Partial Module MOD_BIM_JSON_Export
             ' single bar goes at the start point, and zero or fewer bars produce no output.
             ' Coordinates are used as given, and only rb.D is scaled by cnvXf here. A radius under
             ' 0.003 is replaced by 0.006, so a zero diameter still gives a solid with nonzero
-            ' radius. Each bar uses nine entity numbers, plus whatever
+            ' radius. Each bar uses eleven entity numbers, plus whatever
             ' CreateEssentialRebarProperties advances entityId by.
             Dim sb As New StringBuilder()
             Dim cnvXf As Double = MyI.ConvDX
