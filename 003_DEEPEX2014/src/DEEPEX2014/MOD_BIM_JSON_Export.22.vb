@@ -132,10 +132,7 @@ Partial Module MOD_BIM_JSON_Export
             entityId += 1
 
             ' Create local placement (relative to building storey)
-            result.AppendLine($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,0.0));")
-            Dim slabPlacementOriginId As Integer = entityId : entityId += 1
-            result.AppendLine($"#{entityId}= IFCAXIS2PLACEMENT3D(#{slabPlacementOriginId},$,$);")
-            Dim slabPlacementAxisId As Integer = entityId : entityId += 1
+            Dim slabPlacementAxisId As Integer = AppendOriginAxisPlacement(result, entityId)
             result.AppendLine($"#{entityId}= IFCLOCALPLACEMENT(#{storeyPlacementId},#{slabPlacementAxisId});")
             Dim slabPlacementId As Integer = entityId
             entityId += 1
@@ -166,6 +163,19 @@ Partial Module MOD_BIM_JSON_Export
 
 
             Return result.ToString()
+        End Function
+
+        ''' <summary>
+        ''' Writes a point at (0,0,0) and an IFCAXIS2PLACEMENT3D on it with default axes, and
+        ''' returns the axis placement's id, for an IFCLOCALPLACEMENT at its parent's origin.
+        ''' entityId ends one past the axis placement.
+        ''' </summary>
+        Private Shared Function AppendOriginAxisPlacement(output As StringBuilder, ByRef entityId As Integer) As Integer
+            output.AppendLine($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,0.0));")
+            Dim originId As Integer = entityId : entityId += 1
+            output.AppendLine($"#{entityId}= IFCAXIS2PLACEMENT3D(#{originId},$,$);")
+            Dim axisId As Integer = entityId : entityId += 1
+            Return axisId
         End Function
 
         Private Shared Function CreateDescriptiveSlabReinforcementProperties(ByRef slabSection As ConcreteSection,
