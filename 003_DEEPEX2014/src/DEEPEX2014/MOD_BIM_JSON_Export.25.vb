@@ -86,10 +86,7 @@ Partial Module MOD_BIM_JSON_Export
                     groundGeometryId = globalEntityId : globalEntityId += 1
 
                     ' Create placement for ground element
-                    ifcContent.AppendLine($"#{globalEntityId}= IFCCARTESIANPOINT((0.0,0.0,0.0));")
-                    Dim groundPlacementOriginId As Integer = globalEntityId : globalEntityId += 1
-                    ifcContent.AppendLine($"#{globalEntityId}= IFCAXIS2PLACEMENT3D(#{groundPlacementOriginId},$,$);")
-                    Dim groundPlacementAxisId As Integer = globalEntityId : globalEntityId += 1
+                    Dim groundPlacementAxisId As Integer = AppendOriginAxisPlacement(ifcContent, globalEntityId)
                     ifcContent.AppendLine($"#{globalEntityId}= IFCLOCALPLACEMENT(#{sitePlacementId},#{groundPlacementAxisId});")
                     Dim groundPlacementId As Integer = globalEntityId : globalEntityId += 1
 
@@ -387,10 +384,7 @@ Partial Module MOD_BIM_JSON_Export
                     Dim extrudedGroundSolidId As String = CreateExtrudedGroundSurface(perimeterNodes, groundLevel, convL, globalEntityId, subContextId, groundGeometryId, ifcContent)
 
                     ' Create placement for ground element
-                    ifcContent.AppendLine($"#{globalEntityId}= IFCCARTESIANPOINT((0.0,0.0,0.0));")
-                    Dim groundPlacementOriginId As Integer = globalEntityId : globalEntityId += 1
-                    ifcContent.AppendLine($"#{globalEntityId}= IFCAXIS2PLACEMENT3D(#{groundPlacementOriginId},$,$);")
-                    Dim groundPlacementAxisId As Integer = globalEntityId : globalEntityId += 1
+                    Dim groundPlacementAxisId As Integer = AppendOriginAxisPlacement(ifcContent, globalEntityId)
                     ifcContent.AppendLine($"#{globalEntityId}= IFCLOCALPLACEMENT(#{sitePlacementId},#{groundPlacementAxisId});")
                     Dim groundPlacementId As Integer = globalEntityId : globalEntityId += 1
 
@@ -453,10 +447,7 @@ Partial Module MOD_BIM_JSON_Export
             Dim tessellationId As String = CreateTriangulatedGroundSurface(coordinates, topology, globalEntityId, subContextId, groundGeometryId, ifcContent)
 
             ' Create placement for ground element
-            ifcContent.AppendLine($"#{globalEntityId}= IFCCARTESIANPOINT((0.0,0.0,0.0));")
-            Dim groundPlacementId2OriginId As Integer = globalEntityId : globalEntityId += 1
-            ifcContent.AppendLine($"#{globalEntityId}= IFCAXIS2PLACEMENT3D(#{groundPlacementId2OriginId},$,$);")
-            Dim groundPlacementId2AxisId As Integer = globalEntityId : globalEntityId += 1
+            Dim groundPlacementId2AxisId As Integer = AppendOriginAxisPlacement(ifcContent, globalEntityId)
             ifcContent.AppendLine($"#{globalEntityId}= IFCLOCALPLACEMENT(#{sitePlacementId},#{groundPlacementId2AxisId});")
             ' This placement is for the triangulated branch, and it is parented to the site
             ' placement just like the extruded one.
@@ -645,10 +636,7 @@ Partial Module MOD_BIM_JSON_Export
                 Dim groundProductDefId As Integer = globalEntityId : globalEntityId += 1
 
                 ' Step 6: Create placement for ground element
-                ifcContent.AppendLine($"#{globalEntityId}= IFCCARTESIANPOINT((0.0,0.0,0.0));")
-                Dim groundPlacementOriginId As Integer = globalEntityId : globalEntityId += 1
-                ifcContent.AppendLine($"#{globalEntityId}= IFCAXIS2PLACEMENT3D(#{groundPlacementOriginId},$,$);")
-                Dim groundPlacementAxisId As Integer = globalEntityId : globalEntityId += 1
+                Dim groundPlacementAxisId As Integer = AppendOriginAxisPlacement(ifcContent, globalEntityId)
                 ifcContent.AppendLine($"#{globalEntityId}= IFCLOCALPLACEMENT(#{storeyPlacementId},#{groundPlacementAxisId});")
                 Dim groundPlacementId As Integer = globalEntityId : globalEntityId += 1
 
@@ -710,10 +698,7 @@ Partial Module MOD_BIM_JSON_Export
                     globalEntityId += 1
 
                     ' Create placement for excavation element
-                    ifcContent.AppendLine($"#{globalEntityId}= IFCCARTESIANPOINT((0.0,0.0,0.0));")
-                    Dim excavationPlacementOriginId As Integer = globalEntityId : globalEntityId += 1
-                    ifcContent.AppendLine($"#{globalEntityId}= IFCAXIS2PLACEMENT3D(#{excavationPlacementOriginId},$,$);")
-                    Dim excavationPlacementAxisId As Integer = globalEntityId : globalEntityId += 1
+                    Dim excavationPlacementAxisId As Integer = AppendOriginAxisPlacement(ifcContent, globalEntityId)
                     ifcContent.AppendLine($"#{globalEntityId}= IFCLOCALPLACEMENT(#{storeyPlacementId},#{excavationPlacementAxisId});")
                     Dim excavationPlacementId As Integer = globalEntityId
                     globalEntityId += 1
