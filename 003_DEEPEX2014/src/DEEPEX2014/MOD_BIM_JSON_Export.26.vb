@@ -535,10 +535,7 @@ Namespace DEEPEX2014
                     globalEntityId += 1
 
                     ' Create local placement
-                    voidOperations.AppendLine($"#{globalEntityId}= IFCCARTESIANPOINT((0.0,0.0,0.0));")
-                    Dim excPlacementOriginId As Integer = globalEntityId : globalEntityId += 1
-                    voidOperations.AppendLine($"#{globalEntityId}= IFCAXIS2PLACEMENT3D(#{excPlacementOriginId},$,$);")
-                    Dim excPlacementAxisId As Integer = globalEntityId : globalEntityId += 1
+                    Dim excPlacementAxisId As Integer = AppendOriginAxisPlacement(voidOperations, globalEntityId)
                     voidOperations.AppendLine($"#{globalEntityId}= IFCLOCALPLACEMENT(#{storeyPlacementId},#{excPlacementAxisId});")
                     Dim excPlacementId As Integer = globalEntityId
                     globalEntityId += 1
