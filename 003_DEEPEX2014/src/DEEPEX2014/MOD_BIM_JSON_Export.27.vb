@@ -62,10 +62,7 @@ Partial Module MOD_BIM_JSON_Export
                 globalEntityId += 1
 
                 ' Step 6: Create local placement
-                output.AppendLine($"#{globalEntityId}= IFCCARTESIANPOINT((0.0,0.0,0.0));")
-                Dim groundPlacementOriginId As Integer = globalEntityId : globalEntityId += 1
-                output.AppendLine($"#{globalEntityId}= IFCAXIS2PLACEMENT3D(#{groundPlacementOriginId},$,$);")
-                Dim groundPlacementAxisId As Integer = globalEntityId : globalEntityId += 1
+                Dim groundPlacementAxisId As Integer = AppendOriginAxisPlacement(output, globalEntityId)
                 output.AppendLine($"#{globalEntityId}= IFCLOCALPLACEMENT(#{storeyPlacementId},#{groundPlacementAxisId});")
                 Dim groundPlacementId As Integer = globalEntityId
                 globalEntityId += 1
@@ -170,10 +167,7 @@ Partial Module MOD_BIM_JSON_Export
                                 Dim productShapeId As Integer = globalEntityId
                                 globalEntityId += 1
 
-                                output.AppendLine($"#{globalEntityId}= IFCCARTESIANPOINT((0.0,0.0,0.0));")
-                                Dim placementOriginId As Integer = globalEntityId : globalEntityId += 1
-                                output.AppendLine($"#{globalEntityId}= IFCAXIS2PLACEMENT3D(#{placementOriginId},$,$);")
-                                Dim placementAxisId As Integer = globalEntityId : globalEntityId += 1
+                                Dim placementAxisId As Integer = AppendOriginAxisPlacement(output, globalEntityId)
                                 output.AppendLine($"#{globalEntityId}= IFCLOCALPLACEMENT(#{storeyPlacementId},#{placementAxisId});")
                                 Dim placementId As Integer = globalEntityId
                                 globalEntityId += 1
