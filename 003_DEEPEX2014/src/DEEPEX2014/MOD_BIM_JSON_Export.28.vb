@@ -432,10 +432,7 @@ Partial Module MOD_BIM_JSON_Export
 
 
             ' 9. Create IfcLocalPlacement
-            output.AppendLine($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,0.0));")
-            Dim placementReferenceOriginId As Integer = entityId : entityId += 1
-            output.AppendLine($"#{entityId}= IFCAXIS2PLACEMENT3D(#{placementReferenceOriginId},$,$);")
-            Dim placementReferenceAxisId As Integer = entityId : entityId += 1
+            Dim placementReferenceAxisId As Integer = AppendOriginAxisPlacement(output, entityId)
             output.AppendLine(String.Format("#{0}= IFCLOCALPLACEMENT(#{1},#{2});",
                 entityId, wallSegmentPlacementId, placementReferenceAxisId))
             Dim placementReference As Integer = entityId
@@ -561,10 +558,7 @@ Partial Module MOD_BIM_JSON_Export
 
 
             ' 8. Create IfcLocalPlacement
-            output.AppendLine($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,0.0));")
-            Dim placementReferenceOriginId As Integer = entityId : entityId += 1
-            output.AppendLine($"#{entityId}= IFCAXIS2PLACEMENT3D(#{placementReferenceOriginId},$,$);")
-            Dim placementReferenceAxisId As Integer = entityId : entityId += 1
+            Dim placementReferenceAxisId As Integer = AppendOriginAxisPlacement(output, entityId)
             output.AppendLine(String.Format("#{0}= IFCLOCALPLACEMENT(#{1},#{2});",
                 entityId, wallSegmentPlacementId, placementReferenceAxisId))
             Dim placementReference As Integer = entityId
