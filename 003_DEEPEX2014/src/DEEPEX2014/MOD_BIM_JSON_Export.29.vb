@@ -276,7 +276,6 @@ Partial Module MOD_BIM_JSON_Export
             ' Connect all stiffeners to waler
             If stiffenerIds.Count > 0 Then
 
-                Dim stiffenerList As String = String.Join(",", stiffenerIds.Select(Function(id) $"#{id}"))
                 ' One relation per exported plate links that plate to walerId. They are written
                 ' only when at least one plate succeeded.
                 For Each connectedStiffenerId In stiffenerIds
