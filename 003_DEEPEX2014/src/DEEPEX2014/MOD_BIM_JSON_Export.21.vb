@@ -53,7 +53,7 @@ Partial Module MOD_BIM_JSON_Export
             entityId += 1
 
             ' Create IFCBEAM for grouted body
-            Dim groutedBodyName As String = $"{anchor.Name}_GroutedBody".Replace("'", "''")
+            Dim groutedBodyName As String = $"{anchor.Name}_GroutedBody"
             Dim groutedBodyDesc As String = "Ground anchor grouted/fixed section"
 
             ' The owner history is fixed to #4. The entity is typed USERDEFINED with object type
