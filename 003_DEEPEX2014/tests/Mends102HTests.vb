@@ -3,8 +3,8 @@ Imports System.Text.RegularExpressions
 Imports DEEPEX2014
 
 ''' <summary>
-''' Mends of issue 102, group h: the IFC export (BIM > Export IFC file) of waler stiffener plates,
-''' tiebacks and steel strut profiles.
+''' Mends of issue 102, group h: the IFC export (BIM > Export IFC file) of waler stiffener plates
+''' and steel strut profiles (the tieback placements are tested in Mends102R4Tests).
 ''' </summary>
 Public Class Mends102HTests
 
@@ -29,29 +29,6 @@ Public Class Mends102HTests
         ' IfcRelConnectsElements: GlobalId, OwnerHistory, Name, Description, ConnectionGeometry,
         ' RelatingElement (the waler), RelatedElement (the plate)
         Assert.Matches("IFCRELCONNECTSELEMENTS\('[^']*',#4,'[^']*','[^']*',\$,#99,#" & plateId & "\);", text)
-    End Sub
-
-    <Fact>
-    Public Sub TiebackTendonStartsAtTheTiebacksStartAndItsGroutAtItsFreeLength()
-        Dim setUp As New FormHandlersTests()
-        Dim P = MOD_3D_Project.Project3D
-        Dim tieback As New SupportElement With {.Type = 0, .SectionIndex = 0, .Name = "T1", .Lfree = 10, .Lfix = 5, .Angle = 0}
-        tieback.StartNode.X = 3.0
-        tieback.SetStages(P.MaxNumberOfStages())
-        Dim entityId As Integer = 1000, contextId As Integer = 16, storey As Integer = 30, id As Integer = 0
-        Dim text = MOD_BIM_JSON_Export.ExportDeepEX3DtoJSONBIM.ExportSingleSupportElement(tieback, P, entityId, contextId, storey, id, 1.0, 1.0)
-        ' the tendon or bar sits at its placement's origin: that placement's parent must be placed at
-        ' the start point (3,0,0)
-        Dim bar = Regex.Match(text, "= IFC(?:TENDON|REINFORCINGBAR)\('[^']*',#4,'[^']*','[^']*',\$,#(\d+),")
-        Assert.True(bar.Success)
-        Dim parent = Regex.Match(Entity(text, bar.Groups(1).Value), "^IFCLOCALPLACEMENT\(#(\d+),").Groups(1).Value
-        Dim parentPlacement = Regex.Match(Entity(text, parent), "^IFCLOCALPLACEMENT\(#" & storey & ",#(\d+)\);")
-        Assert.True(parentPlacement.Success, Entity(text, parent))
-        Dim origin = Regex.Match(Entity(text, parentPlacement.Groups(1).Value), "^IFCAXIS2PLACEMENT3D\(#(\d+),").Groups(1).Value
-        Assert.Equal("IFCCARTESIANPOINT((3.000000,0.000000,0.000000));", Entity(text, origin))
-        ' the grout's own point is absolute (the end of the free length), so it is placed in the storey
-        Dim grout = Regex.Match(text, "= IFCBUILDINGELEMENTPROXY\('[^']*',#4,'T1_Grout','[^']*',\$,#(\d+),")
-        Assert.StartsWith("IFCLOCALPLACEMENT(#" & storey & ",", Entity(text, grout.Groups(1).Value))
     End Sub
 
     <Fact>

@@ -3,7 +3,8 @@ Imports DEEPEX2014
 
 ''' <summary>
 ''' Second read of issue 102's IFC export mends: the tieback assembly and its reinforcing bar are
-''' written with the attribute count of their IFC4X3 entities.
+''' written with the attribute count of their IFC4X3 entities, the tendon or bar placed at the
+''' tieback's start and the grout in the storey (group h).
 ''' </summary>
 Public Class Mends102R4Tests
 
@@ -29,11 +30,17 @@ Public Class Mends102R4Tests
         Return parts
     End Function
 
+    ''' <summary>The text of entity #id in the exported lines.</summary>
+    Private Shared Function Entity(text As String, id As String) As String
+        Return Regex.Match(text, "(?m)^#" & id & "= (.*)$").Groups(1).Value.TrimEnd()
+    End Function
+
     <Fact>
-    Public Sub TiebackAssemblyAndBarAreWrittenWithAllTheirAttributes()
+    Public Sub TiebackAssemblyAndBarAreWrittenWithAllTheirAttributesAndPlacements()
         Dim setUp As New FormHandlersTests()
         Dim P = MOD_3D_Project.Project3D
         Dim tieback As New SupportElement With {.Type = 0, .SectionIndex = 0, .Name = "T1", .Lfree = 10, .Lfix = 5, .Angle = 0}
+        tieback.StartNode.X = 3.0
         tieback.SetStages(P.MaxNumberOfStages())
         Dim entityId As Integer = 1000, contextId As Integer = 16, storey As Integer = 30, id As Integer = 0
         Dim text = MOD_BIM_JSON_Export.ExportDeepEX3DtoJSONBIM.ExportSingleSupportElement(tieback, P, entityId, contextId, storey, id, 1.0, 1.0)
@@ -48,5 +55,17 @@ Public Class Mends102R4Tests
         Assert.Equal("$", bar(8))
         Assert.Matches("^\d+\.\d+$", bar(9))
         Assert.Equal("$", bar(13))
+        ' the tendon or bar sits at its placement's origin: that placement's parent must be placed at
+        ' the start point (3,0,0)
+        Dim barLine = Regex.Match(text, "= IFC(?:TENDON|REINFORCINGBAR)\('[^']*',#4,'[^']*','[^']*',\$,#(\d+),")
+        Assert.True(barLine.Success)
+        Dim parent = Regex.Match(Entity(text, barLine.Groups(1).Value), "^IFCLOCALPLACEMENT\(#(\d+),").Groups(1).Value
+        Dim parentPlacement = Regex.Match(Entity(text, parent), "^IFCLOCALPLACEMENT\(#" & storey & ",#(\d+)\);")
+        Assert.True(parentPlacement.Success, Entity(text, parent))
+        Dim origin = Regex.Match(Entity(text, parentPlacement.Groups(1).Value), "^IFCAXIS2PLACEMENT3D\(#(\d+),").Groups(1).Value
+        Assert.Equal("IFCCARTESIANPOINT((3.000000,0.000000,0.000000));", Entity(text, origin))
+        ' the grout's own point is absolute (the end of the free length), so it is placed in the storey
+        Dim grout = Regex.Match(text, "= IFCBUILDINGELEMENTPROXY\('[^']*',#4,'T1_Grout','[^']*',\$,#(\d+),")
+        Assert.StartsWith("IFCLOCALPLACEMENT(#" & storey & ",", Entity(text, grout.Groups(1).Value))
     End Sub
 End Class
