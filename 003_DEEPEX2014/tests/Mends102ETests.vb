@@ -4,8 +4,8 @@ Imports DEEPEX2014
 
 ''' <summary>
 ''' Mends of issue 102, group e: the IFC export (MOD_BIM_JSON_Export) of a single-section wall whose
-''' two ends reach different depths, and the side bars of a T section whose top and bottom covers
-''' differ, and those of a reversed T section whose web is too short for them.
+''' two ends reach different depths, and the side bars of a reversed T section whose web is too
+''' short for them (those of a T section whose covers differ are tested in Mends102R3Tests).
 ''' </summary>
 Public Class Mends102ETests
 
@@ -29,24 +29,6 @@ Public Class Mends102ETests
         Dim depth = Regex.Match(text, "IFCEXTRUDEDAREASOLID\(#\d+,#\d+,#11,([\d.]+)\);")
         Assert.Equal(-12.0, Num(origin.Groups(3).Value), 6)
         Assert.Equal(12.0, Num(depth.Groups(1).Value), 6)
-    End Sub
-
-    <Fact>
-    Public Sub TSectionSideBarsSitAtTheWebCoverOnBothSides()
-        Dim setUp As New FormHandlersTests()
-        ' web 30 wide, top cover 5, bottom (web) cover 8: the side bars stand 8 in from each web face
-        Dim cs As New ConcreteSection() With {.Tw = 30, .H = 100, .Tf = 20, .Bf = 100,
-            .Tsection_DefineSideBars = True, .Tsection_RBspace = 10}
-        cs.Tsection_RBside.D = 1
-        cs.RStop(0).C = 5
-        cs.RSbot(0).C = 8
-        Dim MyI As New MODprojectInfo.ProjectInformation With {.ConvDX = 1, .UnitSystem = 2}
-        Dim m = GetType(MOD_BIM_JSON_Export.ExportDeepEX3DtoJSONBIM).GetMethod("CreateTSectionWallReinforcement", BindingFlags.NonPublic Or BindingFlags.Static)
-        Dim args As Object() = {cs, 20, 15, 3.0, New List(Of Integer), 100, MyI}
-        Dim text = CStr(m.Invoke(Nothing, args))
-        ' the bar tops (z = wall length 3), not the origins of the bars' own placements
-        Dim xs = Regex.Matches(text, "IFCCARTESIANPOINT\(\(([-\d.]+),[-\d.]+,3\.0+\)\)").Cast(Of Match)().Select(Function(x) Num(x.Groups(1).Value)).Distinct().OrderBy(Function(x) x).ToList()
-        Assert.Equal({-7.0, 7.0}, xs)
     End Sub
 
     <Fact>

@@ -1,4 +1,5 @@
 Imports System.Reflection
+Imports System.Text.RegularExpressions
 Imports DEEPEX2014
 
 ''' <summary>
@@ -64,6 +65,10 @@ Public Class Mends102R3Tests
         Dim placement = Attributes(text, "IFCLOCALPLACEMENT")
         Assert.Equal("#20", placement(0))
         Assert.Matches("^#\d+$", placement(1))
+        ' web 30 wide, top cover 5, bottom (web) cover 8: the side bars stand 8 in from each web face
+        ' (group e); the bar tops (z = wall length 3), not the origins of the bars' own placements
+        Dim xs = Regex.Matches(text, "IFCCARTESIANPOINT\(\(([-\d.]+),[-\d.]+,3\.0+\)\)").Cast(Of Match)().Select(Function(x) Double.Parse(x.Groups(1).Value, Globalization.CultureInfo.InvariantCulture)).Distinct().OrderBy(Function(x) x).ToList()
+        Assert.Equal({-7.0, 7.0}, xs)
     End Sub
 
 End Class
