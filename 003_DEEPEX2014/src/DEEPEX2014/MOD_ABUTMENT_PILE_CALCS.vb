@@ -852,9 +852,9 @@ Module MOD_ABUTMENT_PILE_CALCS
                             'For the case where the water is on the Right side
                             Wdepth = MODwater.Water_EL(MyN, XL, DS, Nothing, DS.Staging(0).S(MyN))
                             SVEa = MODwater.Water_UatXYZ(0, DS, XL, Wdepth, Yg, DS.ProjectInfo)
+                            dQa = SVE(P3.Slabs, MyN, XL, Yg, Wdepth, SVEa, ST, MyB, MyW, True, DS.ProjectInfo.UnitSystem, MySoils, DS, False, DS.UseCustomLineMode, MOD_SoilCodes.SoilCodes(0), False, P3)
                             Wdepth = MODwater.Water_EL(MyN, XR, DS, Nothing, DS.Staging(0).S(MyN))
                             SVEb = MODwater.Water_UatXYZ(0, DS, XR, Wdepth, Yg, DS.ProjectInfo)
-                            dQa = SVE(P3.Slabs, MyN, XL, Yg, MODwater.Water_EL(MyN, XL, DS, Nothing, DS.Staging(0).S(MyN)), SVEa, ST, MyB, MyW, True, DS.ProjectInfo.UnitSystem, MySoils, DS, False, DS.UseCustomLineMode, MOD_SoilCodes.SoilCodes(0), False, P3)
                             dQb = SVE(P3.Slabs, MyN, XR, Yg, Wdepth, SVEb, ST, MyB, MyW, True, DS.ProjectInfo.UnitSystem, MySoils, DS, False, DS.UseCustomLineMode, MOD_SoilCodes.SoilCodes(0), False, P3)
                             ' There is one surcharge per surface segment, with end pressures from
                             ' SVE at base elevation. It is active only at stage MyN.
@@ -882,9 +882,9 @@ Module MOD_ABUTMENT_PILE_CALCS
                             'For the case where the water is on the Right side
                             Wdepth = MODwater.Water_EL(MyN, XL, DS, Nothing, DS.Staging(0).S(MyN))
                             SVEa = MODwater.Water_UatXYZ(0, DS, XL, Wdepth, Yg, DS.ProjectInfo)
+                            dQa = SVE(P3.Slabs, MyN, XL, Yg, Wdepth, SVEa, ST, MyB, MyW, True, DS.ProjectInfo.UnitSystem, MySoils, DS, False, DS.UseCustomLineMode, MOD_SoilCodes.SoilCodes(0), False, P3)
                             Wdepth = MODwater.Water_EL(MyN, XR, DS, Nothing, DS.Staging(0).S(MyN))
                             SVEb = MODwater.Water_UatXYZ(0, DS, XR, Wdepth, Yg, DS.ProjectInfo)
-                            dQa = SVE(P3.Slabs, MyN, XL, Yg, MODwater.Water_EL(MyN, XL, DS, Nothing, DS.Staging(0).S(MyN)), SVEa, ST, MyB, MyW, True, DS.ProjectInfo.UnitSystem, MySoils, DS, False, DS.UseCustomLineMode, MOD_SoilCodes.SoilCodes(0), False, P3)
                             dQb = SVE(P3.Slabs, MyN, XR, Yg, Wdepth, SVEb, ST, MyB, MyW, True, DS.ProjectInfo.UnitSystem, MySoils, DS, False, DS.UseCustomLineMode, MOD_SoilCodes.SoilCodes(0), False, P3)
                             Dim Q As New Surcharge
                             Q.RedimStages(DS.GetNumberOfStages)
