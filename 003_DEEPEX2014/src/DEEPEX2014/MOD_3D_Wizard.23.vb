@@ -442,14 +442,7 @@ Partial Module MOD_3D_Wizard
                 Fx2 = (fW1 / Math.Abs(Math.Sin(angW2))) * spaceW2
             End If
             ' The smaller of the two nonzero waler estimates governs.
-            Dim F3 As Double
-            If Fx1 = 0 Then
-                F3 = Fx2
-            ElseIf Fx2 = 0 Then
-                F3 = Fx1
-            Else
-                F3 = Math.Min(Fx1, Fx2)
-            End If
+            Dim F3 As Double = If(Fx1 = 0, Fx2, If(Fx2 = 0, Fx1, Math.Min(Fx1, Fx2)))
             If SET_MODE = 1 Then F3 *= MaxPercentRatio
 
             ' Forces that round to zero leave the strut untouched. Others are rounded to one
