@@ -9,14 +9,14 @@ Imports DEEPEX2014
 ''' </summary>
 Public Class Mends102FTests
 
-    Private Shared Function Invoke(name As String, ParamArray args As Object()) As String
+    Friend Shared Function Invoke(name As String, ParamArray args As Object()) As String
         Dim m = GetType(MOD_BIM_JSON_Export.ExportDeepEX3DtoJSONBIM).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Static)
         Return CStr(m.Invoke(Nothing, args))
     End Function
 
     ' The attributes of the first entity of that type in the text, split at the commas outside
     ' quotes and parentheses.
-    Private Shared Function Attributes(text As String, entity As String) As List(Of String)
+    Friend Shared Function Attributes(text As String, entity As String) As List(Of String)
         Dim line = text.Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries).First(Function(l) l.Contains("= " & entity & "("))
         Dim body = line.Substring(line.IndexOf("(") + 1)
         body = body.Substring(0, body.LastIndexOf(")"))

@@ -9,7 +9,7 @@ Imports DEEPEX2014
 Public Class Mends102HTests
 
     ''' <summary>The text of entity #id in the exported lines.</summary>
-    Private Shared Function Entity(text As String, id As String) As String
+    Friend Shared Function Entity(text As String, id As String) As String
         Return Regex.Match(text, "(?m)^#" & id & "= (.*)$").Groups(1).Value.TrimEnd()
     End Function
 

@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Text.RegularExpressions
 Imports DEEPEX2014
 
@@ -9,44 +8,16 @@ Imports DEEPEX2014
 ''' </summary>
 Public Class Mends102R3Tests
 
-    Private Shared Function Invoke(name As String, ParamArray args As Object()) As String
-        Dim m = GetType(MOD_BIM_JSON_Export.ExportDeepEX3DtoJSONBIM).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Static)
-        Return CStr(m.Invoke(Nothing, args))
-    End Function
-
-    ' The attributes of the first entity of that type in the text, split at the commas outside
-    ' quotes and parentheses.
-    Private Shared Function Attributes(text As String, entity As String) As List(Of String)
-        Dim line = text.Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries).First(Function(l) l.Contains("= " & entity & "("))
-        Dim body = line.Substring(line.IndexOf("(") + 1)
-        body = body.Substring(0, body.LastIndexOf(")"))
-        Dim parts As New List(Of String), depth = 0, quoted = False, start = 0
-        For i = 0 To body.Length - 1
-            Dim c = body(i)
-            If c = "'"c Then
-                quoted = Not quoted
-            ElseIf Not quoted AndAlso c = "("c Then
-                depth += 1
-            ElseIf Not quoted AndAlso c = ")"c Then
-                depth -= 1
-            ElseIf Not quoted AndAlso depth = 0 AndAlso c = ","c Then
-                parts.Add(body.Substring(start, i - start)) : start = i + 1
-            End If
-        Next
-        parts.Add(body.Substring(start))
-        Return parts
-    End Function
-
     <Fact>
     Public Sub CircularWallBarIsWrittenWithAllItsAttributesAndAPlacement()
         Dim rs As New MOD_ConcreteSections.ReinforcementSet With {.N = 1}
         rs.R.Name = "16M" : rs.R.D = 16 : rs.R.Ast = 200
         Dim info As New MODprojectInfo.ProjectInformation With {.ConvDX = 0.001, .UnitSystem = 2}
-        Dim text = Invoke("CreateCircularLongitudinalBars", rs, 0, 20, 15, 3.0, 1.0, 0.05, New List(Of Integer), 100, info)
-        Dim bar = Attributes(text, "IFCREINFORCINGBAR")
+        Dim text = Mends102FTests.Invoke("CreateCircularLongitudinalBars", rs, 0, 20, 15, 3.0, 1.0, 0.05, New List(Of Integer), 100, info)
+        Dim bar = Mends102FTests.Attributes(text, "IFCREINFORCINGBAR")
         Assert.Equal(14, bar.Count)
         Assert.Equal("16.000000", bar(9))
-        Dim placement = Attributes(text, "IFCLOCALPLACEMENT")
+        Dim placement = Mends102FTests.Attributes(text, "IFCLOCALPLACEMENT")
         Assert.Equal("#20", placement(0))
         Assert.Matches("^#\d+$", placement(1))
     End Sub
@@ -60,9 +31,9 @@ Public Class Mends102R3Tests
         cs.RStop(0).C = 5
         cs.RSbot(0).C = 8
         Dim MyI As New MODprojectInfo.ProjectInformation With {.ConvDX = 1, .UnitSystem = 2}
-        Dim text = Invoke("CreateTSectionWallReinforcement", cs, 20, 15, 3.0, New List(Of Integer), 100, MyI)
-        Assert.Equal(14, Attributes(text, "IFCREINFORCINGBAR").Count)
-        Dim placement = Attributes(text, "IFCLOCALPLACEMENT")
+        Dim text = Mends102FTests.Invoke("CreateTSectionWallReinforcement", cs, 20, 15, 3.0, New List(Of Integer), 100, MyI)
+        Assert.Equal(14, Mends102FTests.Attributes(text, "IFCREINFORCINGBAR").Count)
+        Dim placement = Mends102FTests.Attributes(text, "IFCLOCALPLACEMENT")
         Assert.Equal("#20", placement(0))
         Assert.Matches("^#\d+$", placement(1))
         ' web 30 wide, top cover 5, bottom (web) cover 8: the side bars stand 8 in from each web face

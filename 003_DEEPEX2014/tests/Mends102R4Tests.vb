@@ -8,33 +8,6 @@ Imports DEEPEX2014
 ''' </summary>
 Public Class Mends102R4Tests
 
-    ''' <summary>The top-level attributes of the first entity of this type in the exported lines.</summary>
-    Private Shared Function Attributes(text As String, entity As String) As List(Of String)
-        Dim line = text.Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries).First(Function(l) l.Contains("= " & entity & "("))
-        Dim body = line.Substring(line.IndexOf("(") + 1)
-        body = body.Substring(0, body.LastIndexOf(")"))
-        Dim parts As New List(Of String), depth = 0, quoted = False, start = 0
-        For i = 0 To body.Length - 1
-            Dim c = body(i)
-            If c = "'"c Then
-                quoted = Not quoted
-            ElseIf Not quoted AndAlso c = "("c Then
-                depth += 1
-            ElseIf Not quoted AndAlso c = ")"c Then
-                depth -= 1
-            ElseIf Not quoted AndAlso depth = 0 AndAlso c = ","c Then
-                parts.Add(body.Substring(start, i - start)) : start = i + 1
-            End If
-        Next
-        parts.Add(body.Substring(start))
-        Return parts
-    End Function
-
-    ''' <summary>The text of entity #id in the exported lines.</summary>
-    Private Shared Function Entity(text As String, id As String) As String
-        Return Regex.Match(text, "(?m)^#" & id & "= (.*)$").Groups(1).Value.TrimEnd()
-    End Function
-
     <Fact>
     Public Sub TiebackAssemblyAndBarAreWrittenWithAllTheirAttributesAndPlacements()
         Dim setUp As New FormHandlersTests()
@@ -45,12 +18,12 @@ Public Class Mends102R4Tests
         Dim entityId As Integer = 1000, contextId As Integer = 16, storey As Integer = 30, id As Integer = 0
         Dim text = MOD_BIM_JSON_Export.ExportDeepEX3DtoJSONBIM.ExportSingleSupportElement(tieback, P, entityId, contextId, storey, id, 1.0, 1.0)
         ' IfcElementAssembly: ... Tag, AssemblyPlace, PredefinedType
-        Dim assembly = Attributes(text, "IFCELEMENTASSEMBLY")
+        Dim assembly = Mends102FTests.Attributes(text, "IFCELEMENTASSEMBLY")
         Assert.Equal(10, assembly.Count)
         Assert.Equal(".NOTDEFINED.", assembly(9))
         ' A single-bar tieback: IfcReinforcingBar: ... Tag, SteelGrade, NominalDiameter,
         ' CrossSectionArea, BarLength, PredefinedType, BarSurface
-        Dim bar = Attributes(text, "IFCREINFORCINGBAR")
+        Dim bar = Mends102FTests.Attributes(text, "IFCREINFORCINGBAR")
         Assert.Equal(14, bar.Count)
         Assert.Equal("$", bar(8))
         Assert.Matches("^\d+\.\d+$", bar(9))
@@ -59,13 +32,13 @@ Public Class Mends102R4Tests
         ' the start point (3,0,0)
         Dim barLine = Regex.Match(text, "= IFC(?:TENDON|REINFORCINGBAR)\('[^']*',#4,'[^']*','[^']*',\$,#(\d+),")
         Assert.True(barLine.Success)
-        Dim parent = Regex.Match(Entity(text, barLine.Groups(1).Value), "^IFCLOCALPLACEMENT\(#(\d+),").Groups(1).Value
-        Dim parentPlacement = Regex.Match(Entity(text, parent), "^IFCLOCALPLACEMENT\(#" & storey & ",#(\d+)\);")
-        Assert.True(parentPlacement.Success, Entity(text, parent))
-        Dim origin = Regex.Match(Entity(text, parentPlacement.Groups(1).Value), "^IFCAXIS2PLACEMENT3D\(#(\d+),").Groups(1).Value
-        Assert.Equal("IFCCARTESIANPOINT((3.000000,0.000000,0.000000));", Entity(text, origin))
+        Dim parent = Regex.Match(Mends102HTests.Entity(text, barLine.Groups(1).Value), "^IFCLOCALPLACEMENT\(#(\d+),").Groups(1).Value
+        Dim parentPlacement = Regex.Match(Mends102HTests.Entity(text, parent), "^IFCLOCALPLACEMENT\(#" & storey & ",#(\d+)\);")
+        Assert.True(parentPlacement.Success, Mends102HTests.Entity(text, parent))
+        Dim origin = Regex.Match(Mends102HTests.Entity(text, parentPlacement.Groups(1).Value), "^IFCAXIS2PLACEMENT3D\(#(\d+),").Groups(1).Value
+        Assert.Equal("IFCCARTESIANPOINT((3.000000,0.000000,0.000000));", Mends102HTests.Entity(text, origin))
         ' the grout's own point is absolute (the end of the free length), so it is placed in the storey
         Dim grout = Regex.Match(text, "= IFCBUILDINGELEMENTPROXY\('[^']*',#4,'T1_Grout','[^']*',\$,#(\d+),")
-        Assert.StartsWith("IFCLOCALPLACEMENT(#" & storey & ",", Entity(text, grout.Groups(1).Value))
+        Assert.StartsWith("IFCLOCALPLACEMENT(#" & storey & ",", Mends102HTests.Entity(text, grout.Groups(1).Value))
     End Sub
 End Class
