@@ -184,10 +184,7 @@ Partial Module MOD_BIM_JSON_Export
                 Dim rebarProductDefShapeId As Integer = entityId : entityId += 1
 
                 ' Create placement
-                result.AppendLine($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,0.0));")
-                Dim rebarOriginId As Integer = entityId : entityId += 1
-                result.AppendLine($"#{entityId}= IFCAXIS2PLACEMENT3D(#{rebarOriginId},$,$);")
-                Dim rebarAxisPlacementId As Integer = entityId : entityId += 1
+                Dim rebarAxisPlacementId As Integer = AppendOriginAxisPlacement(result, entityId)
                 result.AppendLine($"#{entityId}= IFCLOCALPLACEMENT(#{strutPlacementId},#{rebarAxisPlacementId});")
                 Dim rebarPlacementId As Integer = entityId : entityId += 1
 
