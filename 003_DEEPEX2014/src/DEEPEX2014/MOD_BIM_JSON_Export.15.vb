@@ -138,14 +138,7 @@ Partial Module MOD_BIM_JSON_Export
                 entityId += 1
 
                 ' Create local placement relative to the wall placement
-                result.AppendLine($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,0.0));")
-                Dim barOriginId As Integer = entityId
-                entityId += 1
-
-                result.AppendLine($"#{entityId}= IFCAXIS2PLACEMENT3D(#{barOriginId},$,$);")
-                Dim barAxisPlacementId As Integer = entityId
-                entityId += 1
-
+                Dim barAxisPlacementId As Integer = AppendOriginAxisPlacement(result, entityId)
                 result.AppendLine($"#{entityId}= IFCLOCALPLACEMENT(#{wallPlacementId},#{barAxisPlacementId});")
                 Dim placementId As Integer = entityId
                 entityId += 1
@@ -320,14 +313,7 @@ Partial Module MOD_BIM_JSON_Export
 
 
                 ' Create local placement relative to the wall segment placement
-                result.AppendLine($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,0.0));")
-                Dim barOriginId As Integer = entityId
-                entityId += 1
-
-                result.AppendLine($"#{entityId}= IFCAXIS2PLACEMENT3D(#{barOriginId},$,$);")
-                Dim barAxisPlacementId As Integer = entityId
-                entityId += 1
-
+                Dim barAxisPlacementId As Integer = AppendOriginAxisPlacement(result, entityId)
                 result.AppendLine($"#{entityId}= IFCLOCALPLACEMENT(#{wallSegmentPlacementId},#{barAxisPlacementId});")
                 Dim placementId As Integer = entityId
                 entityId += 1
@@ -444,14 +430,7 @@ Partial Module MOD_BIM_JSON_Export
 
 
                 ' Create local placement - circular tie is already in correct coordinates
-                result.AppendLine($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,0.0));")
-                Dim barOriginId As Integer = entityId
-                entityId += 1
-
-                result.AppendLine($"#{entityId}= IFCAXIS2PLACEMENT3D(#{barOriginId},$,$);")
-                Dim barAxisPlacementId As Integer = entityId
-                entityId += 1
-
+                Dim barAxisPlacementId As Integer = AppendOriginAxisPlacement(result, entityId)
                 result.AppendLine($"#{entityId}= IFCLOCALPLACEMENT(#{wallPlacementId},#{barAxisPlacementId});")
                 Dim placementId As Integer = entityId
                 entityId += 1
