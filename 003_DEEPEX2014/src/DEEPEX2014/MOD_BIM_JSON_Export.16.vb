@@ -440,14 +440,7 @@ Partial Module MOD_BIM_JSON_Export
                 entityId += 1
 
                 ' Create local placement (identity)
-                sb.AppendLine($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,0.0));")
-                Dim barOriginId As Integer = entityId
-                entityId += 1
-
-                sb.AppendLine($"#{entityId}= IFCAXIS2PLACEMENT3D(#{barOriginId},$,$);")
-                Dim barAxisPlacementId As Integer = entityId
-                entityId += 1
-
+                Dim barAxisPlacementId As Integer = AppendOriginAxisPlacement(sb, entityId)
                 sb.AppendLine($"#{entityId}= IFCLOCALPLACEMENT(#{wallPlacementId},#{barAxisPlacementId});")
                 ' The placement has no relative offset, so bar coordinates are in the wall
                 ' placement's frame.
@@ -593,14 +586,7 @@ Partial Module MOD_BIM_JSON_Export
                 entityId += 1
 
                 ' Create local placement (identity)
-                sb.AppendLine($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,0.0));")
-                Dim barOriginId As Integer = entityId
-                entityId += 1
-
-                sb.AppendLine($"#{entityId}= IFCAXIS2PLACEMENT3D(#{barOriginId},$,$);")
-                Dim barAxisPlacementId As Integer = entityId
-                entityId += 1
-
+                Dim barAxisPlacementId As Integer = AppendOriginAxisPlacement(sb, entityId)
                 sb.AppendLine($"#{entityId}= IFCLOCALPLACEMENT(#{wallPlacementId},#{barAxisPlacementId});")
                 Dim placementId As Integer = entityId
                 entityId += 1
