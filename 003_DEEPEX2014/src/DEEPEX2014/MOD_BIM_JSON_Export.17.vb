@@ -105,14 +105,7 @@ Partial Module MOD_BIM_JSON_Export
                 entityId += 1
 
                 ' Create local placement for the bar (at origin, geometry handles the positioning)
-                stepContent.AppendLine($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,0.0));")
-                Dim barOriginId As Integer = entityId
-                entityId += 1
-
-                stepContent.AppendLine($"#{entityId}= IFCAXIS2PLACEMENT3D(#{barOriginId},$,$);")
-                Dim barAxisPlacementId As Integer = entityId
-                entityId += 1
-
+                Dim barAxisPlacementId As Integer = AppendOriginAxisPlacement(stepContent, entityId)
                 stepContent.AppendLine($"#{entityId}= IFCLOCALPLACEMENT(#{wallPlacementId},#{barAxisPlacementId});")
                 Dim barPlacementId As Integer = entityId
                 entityId += 1
@@ -309,14 +302,7 @@ Partial Module MOD_BIM_JSON_Export
                 entityId += 1
 
                 ' Create local placement for the bar (at origin, geometry handles the positioning)
-                stepContent.AppendLine($"#{entityId}= IFCCARTESIANPOINT((0.0,0.0,0.0));")
-                Dim barOriginId As Integer = entityId
-                entityId += 1
-
-                stepContent.AppendLine($"#{entityId}= IFCAXIS2PLACEMENT3D(#{barOriginId},$,$);")
-                Dim barAxisPlacementId As Integer = entityId
-                entityId += 1
-
+                Dim barAxisPlacementId As Integer = AppendOriginAxisPlacement(stepContent, entityId)
                 stepContent.AppendLine($"#{entityId}= IFCLOCALPLACEMENT(#{wallPlacementId},#{barAxisPlacementId});")
                 Dim barPlacementId As Integer = entityId
                 entityId += 1
