@@ -135,7 +135,7 @@ Partial Module MOD_BIM_JSON_Export
             Mod_Math.Rotate_Coordinates(plateZaxis, 0, 0, Math.PI / 2) 'ONLY THE Z AXIS IS ROTATED
 
             ' Create axis placement (using original coordinates)
-            ifcContent.AppendLine(String.Format("#{0}= IFCCARTESIANPOINT(({1},{2},{3}));",
+            ifcContent.AppendLine(String.Format(System.Globalization.CultureInfo.InvariantCulture, "#{0}= IFCCARTESIANPOINT(({1},{2},{3}));",
                            entityId, stubEndPoint.X * convL, stubEndPoint.Y * convL, stubEndPoint.Z * convL))
             Dim plateOriginId As Integer = entityId
             entityId += 1
@@ -253,7 +253,7 @@ Partial Module MOD_BIM_JSON_Export
             ' The second argument is the owner history and is fixed to entity #4. An entity with
             ' that id must exist elsewhere in the same output.
             ifcContent.AppendLine(String.Format("#{0}= IFCPLATE('{1}',#4,'{2}','DeepEX Cover Plate',$,#{3},#{4},$);",
-                                   entityId, plateGuid, plateName, platePlacementId, productDefId))
+                                   entityId, plateGuid, plateName.Replace("'", "''"), platePlacementId, productDefId))
 
             ' The IFCPLATE id is what gets returned and what the material association refers to.
             plateId = entityId
@@ -354,9 +354,11 @@ Partial Module MOD_BIM_JSON_Export
                         Case 1 ' Hydraulic (has no profile)
 
                         Case 2 ' Timber
-                            Dim timberSection = P3.TimberWalerSections(segment.WL_Index)
+                            If segment.WL_Index < P3.TimberWalerSections.Count Then
+                                Dim timberSection = P3.TimberWalerSections(segment.WL_Index)
 
-                            GetOrCreateTimberProfile(timberSection, EntityID, convDX, WalerProfileContentStorage, "TIMBER_WALER_")
+                                GetOrCreateTimberProfile(timberSection, EntityID, convDX, WalerProfileContentStorage, "TIMBER_WALER_")
+                            End If
 
                         Case 3 ' Concrete
                             Dim walSec = P3.WaleSections(segment.WL_Index)
