@@ -177,15 +177,25 @@ Partial Module MOD_BIM_JSON_Export
             Dim guidObject As Guid = Guid.NewGuid()
             Dim guidBytes As Byte() = guidObject.ToByteArray()
 
-            ' Convert to base64 and format for IFC
-            Dim base64Guid As String = Convert.ToBase64String(guidBytes)
+            ' Convert to the IFC base64 alphabet: 2 bits in the first character, then 6 bits each
+            Const ifcChars As String = "0123456789ABCDEFGHIJKLMNOPQRSTUVWXYZabcdefghijklmnopqrstuvwxyz_$"
+            Dim sbGuid As New StringBuilder(22)
+            sbGuid.Append(ifcChars(guidBytes(0) >> 6))
+            For i As Integer = 0 To 20
+                Dim v As Integer = 0
+                For b As Integer = 0 To 5
+                    Dim pos As Integer = 2 + i * 6 + b
+                    v = (v << 1) Or ((guidBytes(pos \ 8) >> (7 - pos Mod 8)) And 1)
+                Next
+                sbGuid.Append(ifcChars(v))
+            Next
+            Dim base64Guid As String = sbGuid.ToString()
 
             ' Clean up and format for IFC (remove special characters, limit length)
             base64Guid = base64Guid.Replace("/", "_").Replace("+", "$").Replace("=", "")
 
-            ' Sixteen GUID bytes encode to 24 base64 characters ending in "==". Stripping the "="
-            ' leaves exactly 22, the IFC GlobalId length. The truncate and pad branches only act
-            ' if that length ever changes.
+            ' The 128 GUID bits encode to exactly 22 characters, the IFC GlobalId length. The
+            ' truncate and pad branches only act if that length ever changes.
             Return If(base64Guid.Length > 22, base64Guid.Substring(0, 22), If(base64Guid.Length < 22, base64Guid.PadRight(22, "0"c), base64Guid))
 
         End Function
@@ -219,7 +229,7 @@ Partial Module MOD_BIM_JSON_Export
             Ilines.Add("#2= IFCORGANIZATION($,'Sample Geotech Inc',$,$,$);")
             Ilines.Add("#3= IFCPERSONANDORGANIZATION(#1,#2,$);")
             ' The last field is the creation date as Unix seconds, taken at export time.
-            Ilines.Add("#4= IFCOWNERHISTORY(#3,$,$,.ADDED.,$,$,$,$," & DateTimeOffset.Now.ToUnixTimeSeconds() & ");")
+            Ilines.Add("#4= IFCOWNERHISTORY(#3,$,$,.ADDED.,$,$,$," & DateTimeOffset.Now.ToUnixTimeSeconds() & ");")
             ' #1 to #4 are hardcoded above, so numbering continues at 5. Every element references
             ' #4 as its owner history.
             LastID = 5
@@ -265,7 +275,7 @@ Partial Module MOD_BIM_JSON_Export
             Ilines.Add($"#{LastID}= IFCLOCALPLACEMENT($,#{IFCPLACEMENT3D});")
             Dim IFCprojectLocationNeutral = LastID
             LastID += 1
-            Ilines.Add($"#{LastID}= IFCSITE('{GenerateIFCGUID()}',#4,'Project Site',$,$,#{IFCprojectLocationNeutral},$,$,.ELEMENT.,($,$),$,$,$);")
+            Ilines.Add($"#{LastID}= IFCSITE('{GenerateIFCGUID()}',#4,'Project Site',$,$,#{IFCprojectLocationNeutral},$,$,.ELEMENT.,$,$,$,$,$);")
             Dim IFCSITE = LastID ' Store actual site ID
             LastID += 1
 
@@ -622,7 +632,7 @@ Partial Module MOD_BIM_JSON_Export
             unitIds.Add(entityId)
             entityId += 1
 
-            Ilines.Add($"#{entityId}= IFCSIUNIT(*,.MASSUNIT.,$,.KILOGRAM.);")
+            Ilines.Add($"#{entityId}= IFCSIUNIT(*,.MASSUNIT.,.KILO.,.GRAM.);")
             unitIds.Add(entityId)
             entityId += 1
 
