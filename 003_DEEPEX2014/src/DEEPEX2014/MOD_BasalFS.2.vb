@@ -250,9 +250,9 @@ Partial Module MOD_BasalFS
                     End If
 
                     dHexc = dHexc + dz
-                    ' H is an elevation: top node elevation minus Hexc minus depth below subgrade,
-                    ' e.g. EL(0)=10, Hexc=4, dHexc=5 gives H=1.
-                    H = MyW.RES.EL(0) - tempDexc - dHexc
+                    ' H is an elevation: subgrade node elevation minus depth below subgrade,
+                    ' e.g. EL(iExc)=6, dHexc=5 gives H=1.
+                    H = MyW.RES.EL(MyW.RES.iExc(MyN)) - dHexc
 
                     tempSoil = SoilAt_XYZ(MyN, MyW.RES.x, H, ST, MyB, Winst, MySoils, tempUserCode,
                                           False, DS, False, False, False, P3.Slabs, P3, 0.0)
