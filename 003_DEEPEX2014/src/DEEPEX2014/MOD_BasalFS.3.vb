@@ -440,7 +440,7 @@ Partial Module MOD_BasalFS
         ' This guard keeps the divisor non-zero and keeps a zero modulus away from Clough_Am,
         ' where it would give an infinite factor.
         If findEL < MyW.SpLI.GetUpperBound(0) And sumRight > 0 Then
-            sumRight = sumRight / (MyW.SpLI.GetUpperBound(0) - findEL)
+            sumRight = sumRight / (MyW.SpLI.GetUpperBound(0) - findEL + 1)
             MyT1 = Clough_Am(sumRight, MyU, OptRecordXML, MyXML, P3.GeneralInfo)
             MyTempAMod = MyT1
         End If
