@@ -343,7 +343,7 @@ SupportRemoved:
                         If OptCantilever = True Then
                             Pay_Boone_Area = Total_Horizontal_Area
                             Concave_Pay_Boone_Area = 0
-                            tempECHO += MySpaceS & "* Wall is cantilever, set concave horizontal volume Ahc= 0 and then Ahs = Aht = " & Math.Round(Concave_Pay_Boone_Area, 3) & P3.GeneralInfo.UnitD & " x " & P3.GeneralInfo.UnitL & vbNewLine
+                            tempECHO += MySpaceS & "* Wall is cantilever, set concave horizontal volume Ahc= 0 and then Ahs = Aht = " & Math.Round(Pay_Boone_Area, 3) & P3.GeneralInfo.UnitD & " x " & P3.GeneralInfo.UnitL & vbNewLine
                             If OptRecordXML Then
                                 MyXML.Add_SimpleEqual("Cantilever wall set concave horizontal volume A", "hc", "0", " and then")
                                 MyXML.Add_SimpleEqual("Sprandel considers all displacement volume A", "hs", Math.Round(Pay_Boone_Area, 6), P3.GeneralInfo.UnitD & "-" & P3.GeneralInfo.UnitL)
@@ -638,7 +638,7 @@ SupportRemoved:
             Next
             ' With a single row, the sum already is the value used; a zero sum stays zero.
             If iAtRZSurface < MyW.SpLI.GetUpperBound(0) And Hsoil > 0 Then
-                Hsoil = Hsoil / (MyW.SpLI.GetUpperBound(0) - iAtRZSurface)
+                Hsoil = Hsoil / (MyW.SpLI.GetUpperBound(0) - iAtRZSurface + 1)
                 tempECHO += MySpaceS & "* Average reloading young modulus for soil from excavation to bottom Eur = " & Math.Round(Hsoil, 3) & " " & P3.GeneralInfo.UnitS & vbNewLine
                 If OptRecordXML Then MyXML.Add_SimpleEqual("E", "ur", Math.Round(Hsoil, 3), P3.GeneralInfo.UnitS & " (Average reloading young modulus for soil from excavation to bottom")
             End If
@@ -805,9 +805,9 @@ Endd:
             Try
 
                 If dir = -1 Then
-                    Dc = Math.Abs((sumDcast - PayBoone) / (SoilPegN - SoilPegSum))
+                    Dc = Math.Abs((sumDcast - PayBoone) / (sumY - sumDpi))
                 ElseIf dir = 1 Then
-                    Dc = Math.Abs((PayBoone - sumDcast) / (SoilPegSum - SoilPegN))
+                    Dc = Math.Abs((PayBoone - sumDcast) / (sumDpi - sumY))
                 End If
 
             Catch ex As Exception
@@ -959,9 +959,8 @@ Endd:
                     tempECHO += MySpaceS & "* Maximum concave settlement and volume Dv.cmax adjusted for integration volumes Dvc.max = Dvc.max x Avc / Avc1= " _
                      & " " & Math.Round(DOld, 3) & " x " & Math.Round(DTemp, 3) & "= " & Math.Round(ThetaMax, 3) & vbNewLine
 
-                    DOld = vc
-                    vc = vc * DTemp
-                    tempECHO += MySpaceS & "* Maximum concave settlement volume Avc adjusted for integration volumes Avc = Avc x (Avc / Avc1)= " _
+                    DOld = Avc1
+                    tempECHO += MySpaceS & "* Maximum concave settlement volume Avc adjusted for integration volumes Avc = Avc1 x (Avc / Avc1)= " _
                          & " " & Math.Round(DOld, 3) & " x " & Math.Round(DTemp, 3) & "= " & Math.Round(vc, 3) & vbNewLine
                     ST.SETTL_AVY = vc + vs
                     tempECHO += MySpaceS & "* Total settlement volume Avt= Avc + Avs " _
