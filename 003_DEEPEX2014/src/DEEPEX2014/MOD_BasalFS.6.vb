@@ -151,7 +151,7 @@ Partial Module MOD_BasalFS
                     Next
                     'Record
                     If OptRecordXML And (iFS >= 0) Then
-                        Call MyXML.Add_SimpleEqual(GREEK_Sigma, "v.eff", Math.Round(vt, 3), MyI.UnitS & " effective vertical stress at excavation level (at subgrade).")
+                        Call MyXML.Add_SimpleEqual(GREEK_Sigma, "v.eff", Math.Round(veff, 3), MyI.UnitS & " effective vertical stress at excavation level (at subgrade).")
 
                         ' The m/p and n/D pairs are the label and subscript pieces of the
                         ' numerator and denominator terms. The arrays e, o, r and u are passed
@@ -267,7 +267,7 @@ Partial Module MOD_BasalFS
             'Find soil at a point down
             If DS.SoilZones.Count = 0 Then
                 For i = 0 To maxN
-                    ztop = ST.WallBottomActive - i * dz_calc
+                    ztop = ZEIList(i)
                     zEI(i) = ztop
                     Dim Stemp As Soil = SoilAt_XYZ(MyN, MyW.RES.x, ztop, ST, MyB, MyWinst, MySoils, tempUserCode, False, DS, False, False, False, P3.Slabs, P3, 0)
                     c_basal(i) = Stemp.c
@@ -283,7 +283,7 @@ Partial Module MOD_BasalFS
             Else
                 Dim stempR As New Soil(False)
                 For i = 0 To maxN
-                    ztop = ST.WallBottomActive - i * dz_calc
+                    ztop = ZEIList(i)
                     zEI(i) = ztop
                     Dim Stemp As Soil = SoilAt_XYZ(MyN, MyW.RES.x, ztop, ST, MyB, MyWinst, MySoils, tempUserCode, False, DS, False, False, False, P3.Slabs, P3, 0)
                     stempR = SoilAt_XYZ(MyN, ST.SurfaceR(0).X, ztop, ST, MyB, MyWinst, MySoils, tempUserCode, False, DS, False, False, False, P3.Slabs, P3, 0)
@@ -341,7 +341,7 @@ Partial Module MOD_BasalFS
 
 
                         If OptRecordXML Then
-                            Call MyXML.Add_SimpleEqual(GREEK_Sigma, "v.eff", Math.Round(vt, 3), MyI.UnitS & " effective vertical stress at excavation level (at subgrade).")
+                            Call MyXML.Add_SimpleEqual(GREEK_Sigma, "v.eff", Math.Round(veff, 3), MyI.UnitS & " effective vertical stress at excavation level (at subgrade).")
 
 
                             Dim e(2) As String, m(2) As String, p(2) As String, o(2) As String, r(1) As String, n(1) As String, D(1) As String, u(1) As String
