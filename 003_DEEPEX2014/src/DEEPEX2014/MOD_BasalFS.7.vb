@@ -70,9 +70,9 @@ Partial Module MOD_BasalFS
         sd0 = SVE(P3.Slabs, MyN, MyW.x + MyW.W, MyEL, ELwR, 0.0, ST, MyB, MyW, True, MyI.UnitSystem, MySoils, DS, False, False, tempUserCode, True, P3)
         sd05 = SVE(P3.Slabs, MyN, MyW.x + MyW.W + 0.5 * Math.Abs(Htemp), MyEL, ELwR, 0.0, ST, MyB, MyW, True, MyI.UnitSystem, MySoils, DS, False, False, tempUserCode, True, P3)
         sd1 = SVE(P3.Slabs, MyN, MyW.x + MyW.W + Math.Abs(Htemp), MyEL, ELwR, 0.0, ST, MyB, MyW, True, MyI.UnitSystem, MySoils, DS, False, False, tempUserCode, True, P3)
-        sr0 = SVE(P3.Slabs, MyN, MyW.x, MyEL, ELwl, 0.0, ST, MyB, MyW, True, MyI.UnitSystem, MySoils, DS, False, False, tempUserCode, True, P3)
-        sr05 = SVE(P3.Slabs, MyN, MyW.x - 0.5 * Math.Abs(Htemp), MyEL, ELwl, 0.0, ST, MyB, MyW, True, MyI.UnitSystem, MySoils, DS, False, False, tempUserCode, True, P3)
-        sr1 = SVE(P3.Slabs, MyN, MyW.x - Math.Abs(Htemp), MyEL, ELwl, 0.0, ST, MyB, MyW, True, MyI.UnitSystem, MySoils, DS, False, False, tempUserCode, True, P3)
+        sr0 = SVE(P3.Slabs, MyN, MyW.x, MyEL, ELwl, 0.0, ST, MyB, MyW, True, MyI.UnitSystem, MySoils, DS, True, False, tempUserCode, True, P3)
+        sr05 = SVE(P3.Slabs, MyN, MyW.x - 0.5 * Math.Abs(Htemp), MyEL, ELwl, 0.0, ST, MyB, MyW, True, MyI.UnitSystem, MySoils, DS, True, False, tempUserCode, True, P3)
+        sr1 = SVE(P3.Slabs, MyN, MyW.x - Math.Abs(Htemp), MyEL, ELwl, 0.0, ST, MyB, MyW, True, MyI.UnitSystem, MySoils, DS, True, False, tempUserCode, True, P3)
         tempUtopRES = MyWres.WpresL(MyWres.RES.iSUR(MyN), MyN)
         tempUtopDR = MyWres.WpresR(MyWres.RES.iExc(MyN), MyN)
     End Select
