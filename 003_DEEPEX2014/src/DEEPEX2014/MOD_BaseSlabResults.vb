@@ -112,8 +112,9 @@ Public Class BaseSlabResults
                 ' Example: n=99, DXmin=50, LE=500 px gives CInt(100*50/500)=10, so every 10th node
                 ' gets an arrow. If LE is 0, CInt overflows and the Catch ends the drawing.
                 Dim step1 As Integer = CInt((n + 1) * DXmin / LE) 'get step of indexes par DXmin pixels
-                ' When the stride is 1 or less, no arrows are drawn at all.
-                If step1 > 1 Then
+                ' A stride below 1 is raised to 1, so an arrow is drawn at every node.
+                If step1 < 1 Then step1 = 1
+                If step1 >= 1 Then
                     For i = 0 To n Step step1
                         y2 = Yo + (MyG.Ymax - z(i)) * ScaleY + VALI(i) * SCLDraw * Sin(a) + Offset * Sin(a) * ScaleY 'offset included!
                         x2 = Xo + ((x(i) - MyG.Xmin) * ScaleX - VALI(i) * SCLDraw * Cos(a) - Offset * Cos(a) * ScaleX)
@@ -129,6 +130,10 @@ Public Class BaseSlabResults
             End If
         Catch ex As Exception
         End Try
+        MyFont.Dispose()
+        myPen1.Dispose()
+        riemp.Dispose()
+        pts.Dispose()
 
         ' This runs after the Catch, so labels are still plotted when drawing failed.
         If Show_MinMax Then PlotValuesLocalMaxMin(g, MyG, SCLDraw, Xo, Yo, Offset, VALI, iR, MyUnit)
@@ -210,7 +215,7 @@ Public Class BaseSlabResults
             i = n
             y1 = Yo + (MyG.Ymax - z(i)) * ScaleY + Offset * Sin(a) * ScaleY   'offset included!
             x1 = Xo + ((x(i) - MyG.Xmin) * ScaleX - Offset * Cos(a) * ScaleX)
-            pts.AddLine(x2, y2, x1, y1)
+            pts.AddLine(x3, y3, x1, y1)
             pts.CloseFigure()
             Dim TrLevel As Integer = Math.Max(ShowTransparentLevel, 25)
             myPen1.Color = ReturnColor(ShowTransparentModel, TrLevel, MyFillBrush.Color)
@@ -218,6 +223,10 @@ Public Class BaseSlabResults
             g.DrawPath(MyPen, pts)
         Catch ex As Exception
         End Try
+        MyFont.Dispose()
+        myPen1.Dispose()
+        riemp.Dispose()
+        pts.Dispose()
 
         If Show_MinMax Then PlotValuesLocalMaximaMin(g, MyG, SCLDraw, Xo, Yo, MyFillBrush, MyPen, Offset, VALI, VALJ, iR, MyUnit, OptTypeValSwitch)
     End Sub
