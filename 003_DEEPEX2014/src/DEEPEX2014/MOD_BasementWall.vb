@@ -366,7 +366,10 @@ Public Module MOD_BasementWall
             Dim LRET As New List(Of BasementWall)
             For Each ITEM In L
                 For Each iTest In ITEM.ConnectionSlabs
-                    LRET.Add(ITEM)
+                    If iTest.ConnectionItemTag = SLAB_TAG Then
+                        LRET.Add(ITEM)
+                        Exit For
+                    End If
                 Next
             Next
             Return LRET
