@@ -66,9 +66,9 @@ Public Module MOD_Bolts
                 If ASTM_Type = 5 Then MyRFD = 0.9
                 ' For graded bolts the strength comes from the tabulated ksi values. Unit system
                 ' 1, index 0 of UnitConvert, is the inch and ksi base those values are written in.
-                ' The area ratio converts Ast between the project units and that base, so the
-                ' product is in kips.
-                TempF = FTensionBoltLRFD(ASTM_Type, 0, MyRFD, MyXMLR, MyI) * Ast * UnitConvert(MyI.UnitSystem - 1).A / UnitConvert(0).A
+                ' The stress and area ratios convert the returned strength and Ast between the
+                ' project units and that base, so the product is in kips.
+                TempF = FTensionBoltLRFD(ASTM_Type, 0, MyRFD, MyXMLR, MyI) * UnitConvert(MyI.UnitSystem - 1).fc / UnitConvert(0).fc * Ast * UnitConvert(MyI.UnitSystem - 1).A / UnitConvert(0).A
                 MyXMLR.Add_SimpleEqual("Design bolt tension F", "t.bolts", "A x ft = " & Math.Round(TempF, 2), "kips")
                 ' Converts the kips result to the project force unit, so the report line above
                 ' shows kips and the line below shows the project unit.
@@ -436,8 +436,8 @@ Public Module MOD_Bolts
                 dR = MOD_Concrete.RebarFrom(MOD_Concrete.Rebars, MySetBarSize(i))
                 db.Name = dR.Name & "/Diam.= " & Math.Round(dR.D, 3) & MyI.UnitD
                 db.Diam = dR.D
-                db.HeadDiam = db.Diam + Math.Round(0.5 / dx, 3)
-                db.HeadThick = Math.Round(1 / dx, 3)
+                db.HeadDiam = db.Diam + Math.Round(0.5 * dx, 3)
+                db.HeadThick = Math.Round(1 * dx, 3)
                 db.Ast = dR.Ast
                 db.ASTM_Type = ASTM_TYPE1
                 B.Add(db)
@@ -579,11 +579,11 @@ Public Module MOD_Bolts
                 MyXML.Add_SimpleEqual("rat", "bolt.t", "0", " no tension")
 
             End If
-            ' Combined ratio. Example: Ft 50, Ftrd 100, Fv 30, Fvrd 90 gives 30/90 + 50/150 =
-            ' 0.667. This exceeds the tension-only ratio of 0.5, so the combined branch below sets
+            ' Combined ratio. Example: Ft 50, Ftrd 100, Fv 30, Fvrd 90 gives 30/90 + 50/140 =
+            ' 0.690. This exceeds the tension-only ratio of 0.5, so the combined branch below sets
             ' the capacity.
-            VV1 = ForceV / Fvst + ForceT / (1.5 * Ftrd)
-            MyXML.Add_OneParameterMergeTwoParameterFraction("rat", "comb", "rat.bolt.t/1.5", "", "+", "F", "shear.ULS", "F", "vrd", Math.Round(VV1, 3), " combined tension-shear stress check")
+            VV1 = ForceV / Fvst + Math.Max(ForceT, 0.0) / (1.4 * Ftrd)
+            MyXML.Add_OneParameterMergeTwoParameterFraction("rat", "comb", "rat.bolt.t/1.4", "", "+", "F", "shear.ULS", "F", "vrd", Math.Round(VV1, 3), " combined tension-shear stress check")
 
             VP1 = Math.Abs(ForceV) / Fvst
             MyXML.Add_FractionSimple("rat", "bolt.v", "", "F", "shear.ULS", "", "", "F", "vrd", "", "", Math.Round(VP1, 3), " shear only stress check")
