@@ -71,7 +71,7 @@ Public Module MOD_BoxSheetPiles
                     Dim R As Double = -MyBaseSheet.h / 2
                     Dim t As Double = MyBaseSheet.b
                     If Not THETArad = 0 Then Rotate_Coordinates(R, t, 0.0, 0.0, THETArad)
-                    SetSheetBaseCoord(True, MyBaseSheet, X1, Y1, R, t, THETArad, False)
+                    SetSheetBaseCoord(True, MyBaseSheet, X1, Y1, R, t, THETArad, True)
                     GenAndDrawSheetPath(g, X1, Y1, Xo, Yo, MyPEN, MYB, SCL) 'UPPER
                     R = MyBaseSheet.h / 2 + MyBaseSheet.Tf
                     t = MyBaseSheet.b
@@ -83,6 +83,12 @@ Public Module MOD_BoxSheetPiles
                     GenAndDrawSheetPath(g, X1, Y1, Xo, Yo, MyPEN, MYB, SCL) 'UPPER
 
             End Select
+            MyPEN.Dispose()
+            MYB.Dispose()
+            MYBin.Dispose()
+            GP.Dispose()
+            GPin.Dispose()
+            F.Dispose()
 
         End Sub
 
@@ -124,7 +130,7 @@ Public Module MOD_BoxSheetPiles
                     Dim R As Double = -MyBaseSheet.Tf + MyBaseSheet.h
                     Dim t As Double = MyBaseSheet.b
                     If Not THETArad = 0 Then Rotate_Coordinates(R, t, 0.0, 0.0, THETArad)
-                    SetSheetBaseCoord(False, MyBaseSheet, X1, Y1, R, t, THETArad, False)
+                    SetSheetBaseCoord(False, MyBaseSheet, X1, Y1, R, t, THETArad, True)
                     GenAndDrawSheetPath(g, X1, Y1, Xo, Yo, MyPEN, MYB, MyG) 'UPPER
                     R = -MyBaseSheet.h
                     t = MyBaseSheet.b
@@ -135,6 +141,12 @@ Public Module MOD_BoxSheetPiles
                     GenAndDrawSheetPath(g, X1, Y1, Xo, Yo, MyPEN, MYB, MyG) 'UPPER
 
             End Select
+            MyPEN.Dispose()
+            MYB.Dispose()
+            MYBin.Dispose()
+            GP.Dispose()
+            GPin.Dispose()
+            F.Dispose()
 
         End Sub
 
@@ -152,6 +164,7 @@ Public Module MOD_BoxSheetPiles
             g.FillPath(MyB, gp)
             ' Drawn after the fill so the black outline stays on top of it.
             g.DrawPath(MyPEN, gp)
+            gp.Dispose()
         End Sub
         Private Sub GenAndDrawSheetPath(ByRef g As Graphics, ByRef x1() As Double, ByRef y1() As Double, ByRef Xo As Integer, ByRef Yo As Integer, ByRef MyPEN As Pen, ByRef MyB As SolidBrush, ByRef SCL As Double)
             ' One screen point per coordinate pair.
@@ -163,6 +176,7 @@ Public Module MOD_BoxSheetPiles
             '
             g.FillPath(MyB, gp)
             g.DrawPath(MyPEN, gp)
+            gp.Dispose()
         End Sub
 
         ''' <summary>
@@ -460,9 +474,8 @@ Public Module MOD_BoxSheetPiles
             ' The first line is the header and has already been skipped.
             While (Not EOF(FilNum))
                 S = LineInput(FilNum)
-                ' The first row starting with DES wins. A designation that is a prefix of a later
-                ' one matches the earlier row instead.
-                If S.StartsWith(DES) Then
+                ' The first row whose designation field equals DES wins.
+                If S.StartsWith(DES & vbTab) Then
                     ' The row is tab-separated and needs at least 25 fields. Numeric fields are
                     ' converted implicitly from text, so malformed text throws.
                     Dim DAT() As String = S.Split(vbTab)
