@@ -296,6 +296,7 @@ Public Module MOD_BracingLine3D
 
             For I = 0 To PT.Count - 1
                 If PT(I).X > Ls Then
+                    N = New NODE
                     Copy_Node3D(PT(I), N)
                     N.X += -Ls
                     BL.PT.Add(N)
@@ -325,12 +326,14 @@ Public Module MOD_BracingLine3D
 
             For I = 0 To PT.Count - 1
                 If PT(I).X <= Ls Then
+                    N = New NODE
                     Copy_Node3D(PT(I), N)
                     BL2.PT.Add(N)
                 End If
             Next
             If BL2.PT.Count > 0 Then
                 If BL2.PT(BL2.PT.Count - 1).X < Ls Then
+                    N = New NODE
                     N.Z = GetElevationAtL(Ls, True)
                     N.X = Ls
                     BL2.PT.Add(N)
@@ -413,7 +416,7 @@ Public Module MOD_BracingLine3D
             Dim SPs As Double = -1
             Dim SPtype As Integer = FindSupportTypeAtX(x, DS)
             If SPtype <> Support_Types.Tiebacks Then
-                Exit Function
+                Return SPs
             End If
             Dim DSindex As Integer = -1
             Dim SPindex As Integer = -1
