@@ -1060,7 +1060,7 @@ Public Module MOD_BuildingClassification
             Dim valDXY As Double = Math.Sqrt(valDX ^ 2 + valDY ^ 2)
             Dim LIM2 As BuildingDamageActionLevelLimit = ReturnHorizontalDisplacementLimitFromValue(valDXY)
             Dim valTOTAL As Double = Math.Sqrt(valDX ^ 2 + valDY ^ 2 + valDZ ^ 2)
-            Dim LIM3 As BuildingDamageActionLevelLimit = ReturnHorizontalDisplacementLimitFromValue(valTOTAL)
+            Dim LIM3 As BuildingDamageActionLevelLimit = ReturnTotalDisplacementLimitFromValue(valTOTAL)
 
             If LIM1 IsNot Nothing Then CATMAX = Math.Max(CATMAX, LIM1.CAT)
             If LIM2 IsNot Nothing Then CATMAX = Math.Max(CATMAX, LIM2.CAT)
@@ -1104,8 +1104,8 @@ Public Module MOD_BuildingClassification
         Public Function ReturnTotalDisplacementLimitFromValue(ByRef VALy As Double) As BuildingDamageActionLevelLimit
             Dim v As Double = Math.Abs(VALy)
             For Each el As BuildingDamageActionLevelLimit In LIMITS
-                If (el.HorizontalLimits.IsActive) Then
-                    If el.HorizontalLimits.IsWithinLimits(v) Then Return el
+                If (el.TotalDisplacementLimits.IsActive) Then
+                    If el.TotalDisplacementLimits.IsWithinLimits(v) Then Return el
                 End If
             Next
             Return Nothing
@@ -1116,6 +1116,7 @@ Public Module MOD_BuildingClassification
             If L IsNot Nothing Then
                 Dim i As Integer = -1
                 For Each el As BuildingDamageActionLevelLimitSet In L
+                    i += 1
                     el.WriteToXML(w, i, "BuildingDamageActionLevelLimitSet")
                 Next
             End If
@@ -1331,6 +1332,7 @@ Public Module MOD_BuildingClassification
                         MyColor = Drawing.Color.FromArgb(iC)
                     Case "SettlementLimits" : SettlementLimits.ReadXML(mywn.ChildNodes)
                     Case "DistortionLimits" : DistortionLimits.ReadXML(mywn.ChildNodes)
+                    Case "HorizontalLimits" : HorizontalLimits.ReadXML(mywn.ChildNodes)
                     Case "TotalDisplacementLimits" : TotalDisplacementLimits.ReadXML(mywn.ChildNodes)
 
                     Case "PercentMin" : PercentMin = mywn.InnerText
