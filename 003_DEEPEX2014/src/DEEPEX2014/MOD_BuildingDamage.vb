@@ -405,35 +405,35 @@ Public Module MOD_BuildingDamage
         ''' Starts at SEVERE and steps down while eH is at or below the strain limit of the current
         ''' curve. Severe leads to MODERATE, moderate to SLIGHT, and slight to NEGLIGIBLE.
         ''' VERYSLIGHT and VERYSEVERE are never returned. Past a curve's distortion intercept the
-        ''' limit is 0, so any positive eH stops there. An eH of exactly 0 always ends at
+        ''' category stops at that curve. Within all intercepts an eH of exactly 0 ends at
         ''' NEGLIGIBLE.
         ''' </summary>
         Public Function DamageCategoryBoscardingCording(ByRef eH As Double, ByRef BETA As Double) As Integer
             Dim AngMax As Double
             DamageCategoryBoscardingCording = DAMAGECATEGORY_SEVERE
             Dim fLIMIT As Double = Set_BoscardingCordingVAL(BETA, AngMax, DAMAGECATEGORY_SEVERE)
-            If BETA > BETA Then
+            If BETA > AngMax Then
             Else
                 If eH > fLIMIT Then
                 Else
                     ''set MODERATE
                     DamageCategoryBoscardingCording = DAMAGECATEGORY_MODERATE
                     fLIMIT = Set_BoscardingCordingVAL(BETA, AngMax, DAMAGECATEGORY_MODERATE)
-                    If BETA > BETA Then
+                    If BETA > AngMax Then
                     Else
                         If eH > fLIMIT Then
                         Else
                             ''set SLIGHT
                             DamageCategoryBoscardingCording = DAMAGECATEGORY_SLIGHT
                             fLIMIT = Set_BoscardingCordingVAL(BETA, AngMax, DAMAGECATEGORY_SLIGHT)
-                            If BETA > BETA Then
+                            If BETA > AngMax Then
                             Else
                                 If eH > fLIMIT Then
                                 Else
                                     ''set negligible
                                     DamageCategoryBoscardingCording = DAMAGECATEGORY_NEGLIGIBLE
                                     fLIMIT = Set_BoscardingCordingVAL(BETA, AngMax, DAMAGECATEGORY_NEGLIGIBLE)
-                                    If BETA > BETA Then
+                                    If BETA > AngMax Then
                                     Else
                                         If eH > fLIMIT Then
                                         End If
@@ -1094,6 +1094,7 @@ Public Module MOD_BuildingDamage
             If P3.GeneralInfo.UnitSystem = 1 Then PeakSearchRange = 50.0 ''m
             Dim SumFactor As Object
             For nNODE As Integer = 0 To nNODES1
+                SumFactor = 0.0
                 Dim MySEG As New List(Of SettlementSegment.SettlementFactors)
                 MySEG = G.StageSettl(IDXstageOfStudy).ReturnSettlementValuesAtSurfacePoint(Me.MyPT(nNODE).X, Me.MyPT(nNODE).Y)
                 RES2.MyDZ(nNODE) = 0.0
@@ -1151,7 +1152,6 @@ Public Module MOD_BuildingDamage
 
                         Dim Xdist As Double = Math.Abs(MySEG(nSL).distFromLine)
                         ''calculate DX from walls
-                        IDXstageOfStudy = Math.Min(MyN1, DS(IDXdesigm).GetNumberOfStages())
                         ' Passing Nothing for Xwall gives 0, so Xdist is taken directly as the
                         ' distance from the wall.
                         Dim nDX As Double = InterpolateDXatElevation(WIDfull, MyPT(nNODE).Z, Xdist, DS(IDXdesigm).Staging(IDXwall).Wres.RES.EL, DS(IDXdesigm).Staging(IDXwall).Wres.dx, Nothing, DISTangleRAD, AdjustForDIST, EXP1, IDXstageDesing)
@@ -1308,6 +1308,7 @@ Public Module MOD_BuildingDamage
             Dim SumFactor As Object
             For nNODE As Integer = 0 To nNODES1 Step STEPnodes
                 iVctr.Add(nNODE)
+                SumFactor = 0.0
 
                 ''this methodology provides average DX, DY values; settlements are accrued based on the distance and position they are respectively to the walls
                 Dim MySEG As New List(Of SettlementSegment.SettlementFactors)
@@ -1357,7 +1358,6 @@ Public Module MOD_BuildingDamage
                         Dim Xdist As Double = Math.Abs(MySEG(nSL).distFromLine)
 
                         ''calculate DX from walls
-                        IDXstageOfStudy = Math.Min(MyN1, DS(IDXdesigm).GetNumberOfStages())
                         Dim nDX As Double = InterpolateDXatElevation(WIDfull, MyPT(nNODE).Z, Xdist, DS(IDXdesigm).Staging(IDXwall).Wres.RES.EL, DS(IDXdesigm).Staging(IDXwall).Wres.dx, Nothing, DISTangleRAD, AdjustForDIST, EXP1, IDXstageDesing)
                         nDX *= MySEG(nSL).fadeFactor * RedFactorJump
                         Dim SIDEfactor As Integer = 1
@@ -1821,6 +1821,7 @@ Public Module MOD_BuildingDamage
                 ' For example, MyDZ(0) = 0.03, MyDZ(nv) = 0.01 and MyL = 20 give a slope of 0.001
                 ' from node nv.
                 Sint = (RES.MyDZ(0) - RES.MyDZ(nv)) / MyL
+                DEL2 = Math.Sqrt((MyPT(1).X - MyPT(nv).X) ^ 2 + (MyPT(1).Y - MyPT(nv).Y) ^ 2)
                 For J = 0 To (nv - 1)
                     DEL = Math.Sqrt((MyPT(J).X - MyPT(nv).X) ^ 2 + (MyPT(J).Y - MyPT(nv).Y) ^ 2)
                     If (RES.MyDH(J) <> 0.0 And RES.MyDH(J + 1) <> 0.0) Then
