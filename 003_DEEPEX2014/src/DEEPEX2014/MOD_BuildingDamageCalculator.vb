@@ -431,7 +431,7 @@ Module MOD_BuildingDamageCalculator
                 myRES.HwallCLEAR -= B.BeamSec.by
 
             End If
-            myRES.LwallCLEAR = W.H - Rco
+            myRES.LwallCLEAR = ll - Rco
             myRES.WallType = W.Type
             myRES.eCrit = B.ExteriorWall.eCrit
             myRES.MatCritIndex = B.ExteriorWall.MatCritIndex
@@ -482,7 +482,7 @@ Module MOD_BuildingDamageCalculator
             If B.HasBeams Then
                 myRES.HwallCLEAR -= B.BeamSec.by
             End If
-            myRES.LwallCLEAR = W.H - Rco
+            myRES.LwallCLEAR = ll - Rco
             myRES.WallType = W.Type
             myRES.Describe = "Interior wall at floor " & K - B.nBasement + 1 & " El. " & Math.Round(W.zb, 3) & ", (" & Math.Round(X1, 3) & ", " & Math.Round(Y1, 3) & " to " & Math.Round(X2, 3) & "," & Math.Round(Y2, 3) & ")"
 
@@ -832,12 +832,16 @@ EXTT:
                     ' be set up before threads start, and ndtmSETTL must not be cleared until the
                     ' threads finish.
                     Call CalculateExtrStructureBase1(Project3D.ExtrudedStructures(K), Project3D.DesignSections, GlobalSettlements3D, Project3D.WallPerimeters, Project3D, Me.ndtmSETTL, K, True)
-                    BuildingDamageCalculatorWithThreads.Calculated.Add(K)
+                    SyncLock BuildingDamageCalculatorWithThreads.Calculated
+                        BuildingDamageCalculatorWithThreads.Calculated.Add(K)
+                    End SyncLock
                 Catch ex As Exception
                     ' A failure is logged and the loop moves on to the next position. J stays -1
                     ' when the position lookup itself failed. A failed structure is not added to
                     ' Calculated, so the caller treats it as still pending.
-                    BuildingDamageCalculatorWithThreads.ErrorCalc.Add(J)
+                    SyncLock BuildingDamageCalculatorWithThreads.ErrorCalc
+                        BuildingDamageCalculatorWithThreads.ErrorCalc.Add(J)
+                    End SyncLock
                 End Try
 
             Next
@@ -853,9 +857,13 @@ EXTT:
                     Dim K As Integer = BuildingDamageCalculatorWithThreads.ExtrudedStructuresToCalc(I)
                     J = K
                     Call CalculateExtrStructureBase1(Project3D.ExtrudedStructures(K), Project3D.DesignSections, GlobalSettlements3D, Project3D.WallPerimeters, Project3D, Me.ndtmSETTL, K, False)
-                    BuildingDamageCalculatorWithThreads.Calculated.Add(K)
+                    SyncLock BuildingDamageCalculatorWithThreads.Calculated
+                        BuildingDamageCalculatorWithThreads.Calculated.Add(K)
+                    End SyncLock
                 Catch ex As Exception
-                    BuildingDamageCalculatorWithThreads.ErrorCalc.Add(J)
+                    SyncLock BuildingDamageCalculatorWithThreads.ErrorCalc
+                        BuildingDamageCalculatorWithThreads.ErrorCalc.Add(J)
+                    End SyncLock
                 End Try
 
             Next
@@ -1098,7 +1106,7 @@ EXTT:
                 Next
             End If
 
-            Dim nCalcPres As Integer = 3
+            Dim nCalcPres As Integer = 4
             If B.Count < 50 Or Not Me.UseMultithread Then
                 For I = 0 To B.Count - 1
                     B(I).WallDamageResults.Clear()
@@ -1275,9 +1283,9 @@ EXTT:
                                 .UnitAreaCost95percent += E.WallDamageSummary.UnitAreaCost95percent
                                 .UnitAreaCostAverage += E.WallDamageSummary.UnitAreaCostAverage
                                 P3.BuildingDamageMaxForView.COST_AVERAGE = Math.Max(E.WallDamageSummary.UnitAreaCostAverage, P3.BuildingDamageMaxForView.COST_AVERAGE)
-                                P3.BuildingDamageMaxForView.COST_95_PERCENT = Math.Max(E.WallDamageSummary.UnitAreaCostAverage, P3.BuildingDamageMaxForView.COST_95_PERCENT)
-                                P3.BuildingDamageMaxForView.TOTAL_AVERAGE_COST = Math.Max(E.WallDamageSummary.UnitAreaCostAverage, P3.BuildingDamageMaxForView.TOTAL_AVERAGE_COST)
-                                P3.BuildingDamageMaxForView.TOTAL_95_COST = Math.Max(E.WallDamageSummary.UnitAreaCostAverage, P3.BuildingDamageMaxForView.TOTAL_95_COST)
+                                P3.BuildingDamageMaxForView.COST_95_PERCENT = Math.Max(E.WallDamageSummary.UnitAreaCost95percent, P3.BuildingDamageMaxForView.COST_95_PERCENT)
+                                P3.BuildingDamageMaxForView.TOTAL_AVERAGE_COST = Math.Max(E.WallDamageSummary.TotalCostAverageMax, P3.BuildingDamageMaxForView.TOTAL_AVERAGE_COST)
+                                P3.BuildingDamageMaxForView.TOTAL_95_COST = Math.Max(E.WallDamageSummary.TotalCost95percentMax, P3.BuildingDamageMaxForView.TOTAL_95_COST)
                             End If
                         End If
                     End If
@@ -1299,7 +1307,7 @@ EXTT:
                                 EMP.TotalCost95percentMax += E.DamageStageCosts(ii).TOTAL_95_COST
                                 EMP.TotalCostAverageMax += E.DamageStageCosts(ii).TOTAL_AVERAGE_COST
 
-                                If EMP.TotalCostAverageMax > 0 Then
+                                If E.DamageStageCosts(ii).TOTAL_AVERAGE_COST > 0 Then
                                     n += 1
 
                                     EMP.UnitAreaCost95percent += E.DamageStageCosts(ii).COST_95_PERCENT
@@ -1363,8 +1371,8 @@ EXTT:
                 E.DamageStageCosts.Add(MyDmgCost)
             Next
             If AreaEST > 0 Then
-                E.WallDamageSummary.UnitAreaCostAverage = E.WallDamageSummary.TotalCostAverageMax / AreaBase
-                E.WallDamageSummary.UnitAreaCost95percent = E.WallDamageSummary.TotalCost95percentMax / AreaBase
+                E.WallDamageSummary.UnitAreaCostAverage = E.WallDamageSummary.TotalCostAverageMax / AreaEST
+                E.WallDamageSummary.UnitAreaCost95percent = E.WallDamageSummary.TotalCost95percentMax / AreaEST
             End If
 
 
