@@ -169,8 +169,6 @@ Public Module MOD_BuildingDamageCostProfile
 
         Public Sub SetAthens()
 
-            ' AreaUnits is not reset here, so it stays ft2 if the New York preset was applied
-            ' earlier.
             SetBurlandMaier()
             If Me.NAME = "" Or Me.NAME.StartsWith("Burland") Then Me.NAME = "Athens, Greece cost"
             CurrencyDescribe = "EUR"
