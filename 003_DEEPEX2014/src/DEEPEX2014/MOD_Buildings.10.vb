@@ -149,6 +149,10 @@ Partial Module MOD_Buildings
             X2 = CDbl(s)
             n = n + s.Length + 1
             '
+            s = e.Substring(n, e.IndexOf(DIVS, n) - n)
+            Y2 = CDbl(s)
+            n = n + s.Length + 1
+            '
             s = e.Substring(n, e.IndexOf(vbNewLine, n) - n)
             Z2 = CDbl(s)
             n = n + s.Length + 2
@@ -300,6 +304,9 @@ Partial Module MOD_Buildings
 
             g.FillRectangle(myBrush, PX1, PY1, wx, wy)
             g.DrawRectangle(MyPen, PX1, PY1, wx, wy)
+            MyPen.Dispose()
+            myFont.Dispose()
+            myBrush.Dispose()
         End Sub
         Public Sub Draw_BuildingBeam2D_RotatedAxis(ByRef MyN As Integer, ByRef g As Graphics, ByRef MyG As GraphSetting,
                                  ByRef SCLx As Double, ByRef SCLz As Double, ByRef Xo As Integer, ByRef Zo As Integer,
@@ -341,6 +348,9 @@ Partial Module MOD_Buildings
 
             g.FillRectangle(myBrush, PX1, PY1, wx, wy)
             g.DrawRectangle(MyPen, PX1, PY1, wx, wy)
+            MyPen.Dispose()
+            myFont.Dispose()
+            myBrush.Dispose()
         End Sub
 
 
@@ -617,6 +627,9 @@ Partial Module MOD_Buildings
             myBrush.Color = MyColor
             g.FillRectangle(myBrush, PX1, PY1, wx, wy)
             g.DrawRectangle(MyPen, PX1, PY1, wx, wy)
+            MyPen.Dispose()
+            myFont.Dispose()
+            myBrush.Dispose()
         End Sub
 
     End Class
