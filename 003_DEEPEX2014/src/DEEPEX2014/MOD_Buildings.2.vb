@@ -215,7 +215,7 @@ Partial Module MOD_Buildings
                         For ss = 0 To nST
                             Columns(i, j, 0).IsSupportedOnFooting(ss) = True
 
-                            If nFloors > 0 Or nBasement > 0 Then
+                            If (nFloors + nBasement) > 1 Then
                                 Columns(i, j, 0).IsSupportingCol(ss) = True
                             Else
                                 Columns(i, j, 0).IsSupportingCol(ss) = False
@@ -419,10 +419,10 @@ Partial Module MOD_Buildings
                         Floors(i, j, k).Level_N = 0 - nBasement + k
 
                         For ss = 0 To nST
-                            Floors(i, j, k).IsSupportedOnCol(0, ss) = FloorOnFooting
-                            Floors(i, j, k).IsSupportedOnCol(1, ss) = FloorOnFooting
-                            Floors(i, j, k).IsSupportedOnCol(2, ss) = FloorOnFooting
-                            Floors(i, j, k).IsSupportedOnCol(3, ss) = FloorOnFooting
+                            Floors(i, j, k).IsSupportedOnCol(0, ss) = Not FloorOnFooting
+                            Floors(i, j, k).IsSupportedOnCol(1, ss) = Not FloorOnFooting
+                            Floors(i, j, k).IsSupportedOnCol(2, ss) = Not FloorOnFooting
+                            Floors(i, j, k).IsSupportedOnCol(3, ss) = Not FloorOnFooting
                             Floors(i, j, k).IsSupportedOnWall(0, ss) = FloorOnFooting
                             Floors(i, j, k).IsSupportedOnWall(1, ss) = FloorOnFooting
                             Floors(i, j, k).IsSupportedOnWall(2, ss) = FloorOnFooting
@@ -565,7 +565,7 @@ Partial Module MOD_Buildings
                                     Beams(n).SupFL_I(1, ss) = i
                                     Beams(n).SupFL_J(1, ss) = j
                                     Beams(n).SupFL_K(1, ss) = 0
-                                    Beams(n).SupIndex(1, ss) = 1
+                                    Beams(n).SupIndex(1, ss) = 0
 
                                     p = 1
                                     Floors(Beams(n).SupFL_I(p, ss), Beams(n).SupFL_J(p, ss), Beams(n).SupFL_K(p, ss)).HasBeam(Beams(n).SupIndex(p, ss), ss) = True
@@ -613,6 +613,13 @@ Partial Module MOD_Buildings
                                 Beams(n).Z2 = Beams(n).Z1
                             End If
                             Beams(n).SEC = GradeBeam
+                            'MATERIAL
+                            Select Case MyI.UnitSystem
+                                Case 1
+                                    Beams(n).MAT.g = 0.15 'BEAM WEIGHT DENSITY
+                                Case Else
+                                    Beams(n).MAT.g = MOD_3D_Project.Project3D.Concrete(0).g ' CONCRETE BEAM WEIGHT DENSITY
+                            End Select
                             Beams(n).IsSupportedOnFooting = True
                             'INDICES OF THE COLUMNS AT THE BEAM ENDS
                             Beams(n).Sup_ColIndex1I = i
@@ -691,6 +698,8 @@ Partial Module MOD_Buildings
                     Next ss
                 Next i
             End If
+
+            If Not HasBeams AndAlso Not HasGradeBeams Then Beams = Nothing
 
             'GENERATING FLOOR BEAMS IF PRESENT
             If HasBeams Then
@@ -791,7 +800,7 @@ Partial Module MOD_Buildings
                                             Floors(Beams(n).SupFL_I(p, ss), Beams(n).SupFL_J(p, ss), Beams(n).SupFL_K(p, ss)).BeamIndex(Beams(n).SupIndex(p, ss)) = n
 
                                             'AND for beam p=1 supported floor = Floors(i,j,k)
-                                            Beams(n).SupType(1) = 0 : Beams(n).SupFL_I(1, ss) = i : Beams(n).SupFL_J(1, ss) = j : Beams(n).SupFL_K(1, ss) = k : Beams(n).SupIndex(1, ss) = 1
+                                            Beams(n).SupType(1) = 0 : Beams(n).SupFL_I(1, ss) = i : Beams(n).SupFL_J(1, ss) = j : Beams(n).SupFL_K(1, ss) = k : Beams(n).SupIndex(1, ss) = 0
                                             p = 1
                                             Floors(Beams(n).SupFL_I(p, ss), Beams(n).SupFL_J(p, ss), Beams(n).SupFL_K(p, ss)).HasBeam(Beams(n).SupIndex(p, ss), ss) = True
                                             Floors(Beams(n).SupFL_I(p, ss), Beams(n).SupFL_J(p, ss), Beams(n).SupFL_K(p, ss)).BeamIndex(Beams(n).SupIndex(p, ss)) = n
