@@ -326,13 +326,13 @@ Partial Module MOD_Buildings
                         mX = Foot.GetUpperBound(0)
                         nodex1 = Math.Min(Foot(0, nY).x, Foot(mX, nY).x) 'feet
                         nodex2 = Math.Max(Foot(0, nY).x, Foot(mX, nY).x) 'feet
-                        ' The slab top is the base area elevation raised by FloorTBase, and the
-                        ' rectangle is then shifted down by the thickness of the first footing.
+                        ' The slab top is the base area elevation raised by FloorTBase, as in the
+                        ' rotated-section drawing.
                         nodeZ = BaseArea.Z(MyN) + FloorTBase
                         ' Screen Z grows downward, so elevations are taken from Ymax. The Double
                         ' results are rounded into Integer pixels.
                         X1 = Xo + (nodex1 - MyG.Xmin) * MyG.ScaleX
-                        Z1 = Zo + (MyG.Ymax - nodeZ - Foot(0, 0).T) * MyG.ScaleY
+                        Z1 = Zo + (MyG.Ymax - nodeZ) * MyG.ScaleY
                         H1 = FloorTBase * MyG.ScaleY
                         W1 = (nodex2 - nodex1) * MyG.ScaleX
                         g.FillRectangle(Brushes.Gray, X1, Z1, W1, H1)
