@@ -727,7 +727,7 @@ Partial Module MOD_Buildings
             Else
                 ' NOT A FULL BUILDING MODEL ACTIVE
 
-                NNN = IsActive.GetUpperBound(0)
+                If IsActive Is Nothing Then NNN = -1 Else NNN = IsActive.GetUpperBound(0)
                 ' Short-version files hold only general parameters, so the full model is generated
                 ' here from those parameters and the stage count.
                 Create_RectBuilding(HasBeams, HasGradeBeams, HasExteriorWalls, HasInteriorWalls, NNN, MyI)
