@@ -216,7 +216,7 @@ Partial Module MOD_Buildings
                     Next j
 
                 Catch ex As Exception
-                    If ROW1 >= 0 And ROW2 >= 0 And ROW3 >= 0 Then
+                    If ROW1 >= 0 And j <= ROW1 Then
 
                         MsgBox(ex.ToString, MsgBoxStyle.OkOnly, MyProgName & ": Error saving building wall " & j)
 
