@@ -15,7 +15,7 @@ Partial Module MOD_Buildings
             If DS.UseRightWall = True Then
                 Dim X As Double = Me.X0
                 Dim Y As Double = Me.Y0
-                If DS.AngleFromY = 0 Then
+                If DS.AngleFromY <> 0 Then
                     Call Mod_Math.Rotate_Coordinates(X, Y, DS.Staging(0).MyWall.X, DS.Staging(0).MyWall.Y, -RAD(DS.AngleFromY))
                 End If
 
@@ -39,7 +39,7 @@ Partial Module MOD_Buildings
             Dim iWallSide As Int32 = 1
             Dim X As Double = Me.X0
             Dim Y As Double = Me.Y0
-            If DS.AngleFromY = 0 Then
+            If DS.AngleFromY <> 0 Then
                 Call Mod_Math.Rotate_Coordinates(X, Y, DS.Staging(0).MyWall.X, DS.Staging(0).MyWall.Y, -RAD(DS.AngleFromY))
             End If
             ' A building exactly on the wall line counts as side -1.
