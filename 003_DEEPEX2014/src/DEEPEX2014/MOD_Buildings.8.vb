@@ -185,6 +185,7 @@ Partial Module MOD_Buildings
         Public Sub CopyStage(ByRef N1 As Integer, ByRef N2 As Integer)
             Dim I As Integer
             DL(N2) = DL(N1)
+            LL(N2) = LL(N1)
             Dim nSIDES As Integer = HasBeam.GetUpperBound(0)
             W(N2) = W(N1)
             WDL(N2) = WDL(N1)
@@ -519,9 +520,9 @@ Partial Module MOD_Buildings
 
             Dim xs, ys, W, H As Integer
 
-            ' The section starts at X(1) and is |X(1) - X(0)| wide; no other perimeter point is
-            ' used.
-            xs = CInt(Xo + (X(1) - MyG.Xmin) * SCLx)  'Pixel Unit
+            ' The section starts at the smaller of X(0) and X(1) and is |X(1) - X(0)| wide; no
+            ' other perimeter point is used.
+            xs = CInt(Xo + (System.Math.Min(X(0), X(1)) - MyG.Xmin) * SCLx)  'Pixel Unit
             ' Screen Y grows downward, so Ymax - Z puts higher floors nearer Zo and the slab is
             ' drawn from Z downward by T.
             ys = CInt(Zo + (MyG.Ymax - Z) * SCLz)  'Pixel Line Zero
@@ -530,6 +531,9 @@ Partial Module MOD_Buildings
 
             g.FillRectangle(myBrush, xs, ys, W, H)
             g.DrawRectangle(Pen, xs, ys, W, H)
+            Pen.Dispose()
+            fONT.Dispose()
+            myBrush.Dispose()
 
 
         End Sub
@@ -577,6 +581,9 @@ Partial Module MOD_Buildings
 
             g.FillRectangle(myBrush, xs, ys, W, H)
             g.DrawRectangle(Pen, xs, ys, W, H)
+            Pen.Dispose()
+            fONT.Dispose()
+            myBrush.Dispose()
 
         End Sub
 
