@@ -152,7 +152,6 @@ Partial Public Module MOD_Buildings
 
     Public Sub ModifyUnits_STRMaterial(ByRef M As MOD_Materials.StructuralMaterial, ByRef U As ModMain.UnitConversion, ByRef DoROund As Boolean)
         M.E *= U.E
-        M.Fb *= U.fc
         M.Fc *= U.fc
         ' Materials without a thickness table get one-entry arrays, so the loops below have
         ' something to convert and round.
@@ -163,6 +162,7 @@ Partial Public Module MOD_Buildings
             ReDim M.TH(0)
             M.Ft(0) = M.Fb
         End If
+        M.Fb *= U.fc
         For i = 0 To M.Ft.GetUpperBound(0)
             M.Ft(i) *= U.fc
             M.Fut(i) *= U.fc
