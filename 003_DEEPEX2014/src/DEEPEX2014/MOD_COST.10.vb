@@ -77,7 +77,7 @@ Partial Module MOD_COST
             Case 7 'REGION
                 Llength = 0
 
-            Case 1, 8 'SHEET PILE
+            Case 1, 8, 9 'SHEET PILE
                 Llength = 0
                 A_SHP = WallLength
                 L_SHP = WallLength
@@ -478,7 +478,7 @@ Partial Module MOD_COST
                              ByRef R As RT_Wall,
                              ByRef OptConsiderAsSecondary As Boolean,
                              ByRef OptUseUserLength As Boolean,
-                             ByRef UserLength As Boolean,
+                             ByRef UserLength As Double,
                              ByRef Wres As WallResults, ByRef WallLength As Double, ByRef MyWi As WallInstance, ByRef P3 As Project3D_Deep)
 
         Dim LaggingHeight As Double
@@ -621,13 +621,13 @@ Partial Module MOD_COST
 
                 Case 2
                     ' Converts the width W.W into the units of SCP_ST_D before the ratio is taken.
-                    If myI.UnitSystem = 1 Then Section_Diameter = W.W / 12
+                    If myI.UnitSystem = 1 Then Section_Diameter = W.W * 12
                     If myI.UnitSystem = 2 Then Section_Diameter = W.W * 100
 
                     PCost = Section_Factor_LIMIT_MAX_1 * (Section_Diameter / C.C_WALL.SCP_ST_D) ^ (SectionSize_Exponent)
 
                 Case 3
-                    If myI.UnitSystem = 1 Then Section_Diameter = W.W / 12
+                    If myI.UnitSystem = 1 Then Section_Diameter = W.W * 12
                     If myI.UnitSystem = 2 Then Section_Diameter = W.W * 100
 
                     PCost = Section_Factor_LIMIT_MAX_1 * (Section_Diameter / C.C_WALL.SCP_ST_D) ^ (SectionSize_Exponent)
@@ -800,13 +800,14 @@ Partial Module MOD_COST
         SC.Cwall_INST_Tremie += C.Cwall_INST_Tremie
         SC.Cwall_INST_Trench += C.Cwall_INST_Trench
         SC.Cwall_INST_Lagging += C.Cwall_INST_Lagging
+        SC.Cwall_INST_Conc += C.Cwall_INST_Conc
         'Calculate total capital costs and add it up
 
         SC.Cwall_MAT += C.Cwall_MAT
         SC.Cwall_INST += C.Cwall_INST
         SC.Cwall += C.Cwall
     End Sub
-    Public Sub Cost_AddAllWallElements(ByRef DS As DesignSection, ByRef MyN As Integer, ByRef C As COST, ByRef SC As StageCost, ByVal Minst As Double, ByVal Mmat As Double, ByRef B As Boring, ByRef MyI As ProjectInformation, ByRef OptUseUserLength As Boolean, ByRef UserLength As Boolean, ByRef P3 As Project3D_Deep)
+    Public Sub Cost_AddAllWallElements(ByRef DS As DesignSection, ByRef MyN As Integer, ByRef C As COST, ByRef SC As StageCost, ByVal Minst As Double, ByVal Mmat As Double, ByRef B As Boring, ByRef MyI As ProjectInformation, ByRef OptUseUserLength As Boolean, ByRef UserLength As Double, ByRef P3 As Project3D_Deep)
 
 
         ' Each active element is added into the same SC.
