@@ -382,11 +382,7 @@ Partial Module MOD_COST
             If nl = 1 Then
                 Nl1_2 = B.MyLayers(1).EL
                 Nl2_2 = MyI.Bottom
-                If ztop <= Nl1_2 And P3.Soils(B.MyLayers(1).LayerIndx).SoilType = SoilTypes.Rock Then
-                    Calculate_TiebackRock_L = Lfree + Lfix
-                Else
-                    Calculate_TiebackRock_L = 0.0#
-                End If
+                Calculate_TiebackRock_L /= Math.Abs(Math.Sin(Angle * Math.PI / 180.0#))
             Else
                 For icnt = 1 To nl - 1
                     Nl1 = B.MyLayers(icnt).EL
@@ -528,8 +524,8 @@ Partial Module MOD_COST
                         WB(i) *= C.Exc_Lsup
                     End If
                 Next
-                W *= C.Exc_L
-                Wtimber *= C.Exc_L
+                W *= C.Exc_Lsup
+                Wtimber *= C.Exc_Lsup
             End If
 
             Dim C_MAT() As Double
