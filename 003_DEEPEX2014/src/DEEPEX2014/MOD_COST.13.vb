@@ -104,14 +104,15 @@ Partial Module MOD_COST
             ' inclusive. Staging must therefore hold GetNumberOfWalls + 1 entries.
             For K As Integer = 1 To DS.GetNumberOfWalls
 
+                MaxExcK = 0
                 For N = 0 To MyN
-                    ' MaxExcK is declared outside the section loop and is not reset, so section K
-                    ' uses the deepest value seen over sections 1 to K. Levels are read through
+                    ' MaxExcK is reset for each section, so section K uses the deepest value over
+                    ' its own stages, measured from its own wall top. Levels are read through
                     ' iExc(N), which holds an index into EL, not a level.
-                    MaxExcK = Math.Max(MaxExcK, DS.Staging(1).MyWall.Top - DS.Staging(K).Wres.RES.EL(DS.Staging(K).Wres.RES.iExc(N)))
+                    MaxExcK = Math.Max(MaxExcK, DS.Staging(K).MyWall.Top - DS.Staging(K).Wres.RES.EL(DS.Staging(K).Wres.RES.iExc(N)))
                 Next
 
-                If DS.BaseWallIsActive(1, MyN) Then
+                If DS.BaseWallIsActive(K, MyN) Then
                     'only the first wall receives active earth pressure, the second wall section is added as RT_surc_walx:
                     Calculate_Wall_Quantities(DS.GetWallSection(K, P3), _
                                               DS.Staging(K).S(MyN).Cost_S, _
@@ -260,7 +261,7 @@ Partial Module MOD_COST
             For K As Integer = 1 To DS.GetNumberOfWalls
 
                 For N = 0 To MyN
-                    ' MaxExcK carries over between sections, as in the first overload.
+                    ' MaxExcK carries over between sections.
                     MaxExcK = Math.Max(MaxExcK, DS.Staging(1).MyWall.Top - DS.Staging(K).Wres.RES.EL(DS.Staging(K).Wres.RES.iExc(N)))
                 Next
 
