@@ -33,11 +33,12 @@ Partial Module MOD_COST
             ' Index 0 is the base wall section, and parallel sections are numbered from 1 to
             ' GetNumberOfWalls.
             For j As Integer = 1 To DS.GetNumberOfWalls()
+                MyDepth1 = 0
                 For i = 0 To MyN
-                    MyDepth1 = Math.Max(MyDepth1, DS.Staging(1).MyWall.Top - DS.Staging(j).Wres.RES.EL(DS.Staging(j).Wres.RES.iExc(i)))
+                    MyDepth1 = Math.Max(MyDepth1, DS.Staging(j).MyWall.Top - DS.Staging(j).Wres.RES.EL(DS.Staging(j).Wres.RES.iExc(i)))
                 Next
 
-                If DS.BaseWallIsActive(1, MyN) Then
+                If DS.BaseWallIsActive(j, MyN) Then
                     ' A parallel section with the same wall index as the base reuses Wsec0. Any
                     ' other section gets its own wall from GetWallSection.
                     If DS.MyWall(j).MyWallIndex = DS.MyWall(0).MyWallIndex Then
@@ -259,6 +260,10 @@ Partial Module MOD_COST
             MyS = "STAGE COST NOT ESTIMATED"
         End If
         g.DrawString(MyS, MyFont, MyBrush, xLOC, Yloc)
+        MyPenTo.Dispose()
+        MyFont.Dispose()
+        MyBrush.Dispose()
+        MyBrush_blue.Dispose()
     End Sub
     Public Sub Cost_PrepareSummaryTable(ByRef S As String(,), ByRef ST As List(Of Stage), ByRef C As COST, ByRef UseShortDES As Boolean, ByRef MyI As MODprojectInfo.ProjectInformation)
         Dim i As Integer
@@ -473,8 +478,21 @@ Partial Module MOD_COST
             MyS = MyS & " , City: " & C.CityCST.City & ""
             MyS = MyS & " , State: " & C.StateDes & ""
             g.DrawString(MyS, MyFontm, MyBrushText, CSng(MyXo + MyWidth / 2 - MyS.Length * 3.5), CSng(30))
+            MyFontP.Dispose()
+            MyFontm.Dispose()
+            MyBrushText.Dispose()
+            MyGraphData.MajorGridPenX.Dispose()
+            MyGraphData.MinorGridPenY.Dispose()
+            MyGraphData.MajorGridPenY.Dispose()
+            MyGraphData.MinorGridPenX.Dispose()
+            MyGraphData.XaxisPen.Dispose()
+            MyGraphData.YaxisPen.Dispose()
         Catch ex As Exception
         End Try
+        MyPen.Dispose()
+        For i = 0 To 4
+            MyDataSeries(i).MyPen.Dispose()
+        Next
     End Sub
 
 End Module
