@@ -8,7 +8,7 @@ Partial Module MOD_COST
 
     Public Sub Draw_TotalCostGraph_vs_Time(ByRef target As Object, ByRef ST As List(Of Stage), ByRef EXPT As ExpenseTracking, ByRef C As COST, ByVal ShowExpenseTrack As Boolean, ByRef P3 As Project3D_Deep)
         ' target is late bound, so it must provide CreateGraphics, Width and Height at run time.
-        Dim MyGraphics As Graphics = target.creategraphics
+        Using MyGraphics As Graphics = target.creategraphics
 
         Dim ch, cw As Integer
         Dim nS, NE As Integer
@@ -425,10 +425,25 @@ Partial Module MOD_COST
 
 
             MyGraphics.DrawString(graphTitle, smallFont, myBrush, (target.Width) / 2 - (graphTitle.Length * 3.5), 30)
+            mygraphFont.Dispose()
+            smallFont.Dispose()
+            myBrush.Dispose()
 
 
         Catch ex As Exception
+        Finally
+            Pen_Black.Dispose()
+            For NE = 0 To 5
+                If myPen(NE).MyPen IsNot Nothing Then myPen(NE).MyPen.Dispose()
+            Next NE
+            If GraphData1.MajorGridPenX IsNot Nothing Then GraphData1.MajorGridPenX.Dispose()
+            If GraphData1.MinorGridPenX IsNot Nothing Then GraphData1.MinorGridPenX.Dispose()
+            If GraphData1.MajorGridPenY IsNot Nothing Then GraphData1.MajorGridPenY.Dispose()
+            If GraphData1.MinorGridPenY IsNot Nothing Then GraphData1.MinorGridPenY.Dispose()
+            If GraphData1.XaxisPen IsNot Nothing Then GraphData1.XaxisPen.Dispose()
+            If GraphData1.YaxisPen IsNot Nothing Then GraphData1.YaxisPen.Dispose()
         End Try
+        End Using
 
     End Sub
     ''' <summary>
