@@ -87,7 +87,7 @@ Partial Module MOD_COST
                     j0 += 1
                     S(0, j0) = "Drilled Piles/Concrete"
                     S(1, j0) = Ub 'cubic yards or cubic meters
-                    S(2, j0) = Math.Round(SC.Qwall_Steel_W, 1) 'volume input in m3 or cft
+                    S(2, j0) = Math.Round(SC.Qwall_Conc_V, 1) 'volume input in m3 or cft
                     S(3, j0) = Math.Round(SC.Cwall_MAT_Conc, 1) 'material cost
                     ' A dash replaces a number, so this column cannot be read back as numeric in
                     ' every row.
@@ -116,7 +116,7 @@ Partial Module MOD_COST
                 End Try
 
                 S(1, j0) = Utim
-                S(2, j0) = Math.Round(SC.Qwall_Steel_L, 1) 'volume input in tons
+                S(2, j0) = Math.Round(SC.Qwall_Steel_W, 1) 'volume input in tons
                 S(3, j0) = Math.Round(SC.Cwall_MAT_Steel, 1) 'material cost
                 S(4, j0) = Math.Round(SC.Cwall_INST_Steel, 1) 'installation cost
                 S(5, j0) = Math.Round(SC.Cwall_MAT_Steel + SC.Cwall_INST_Steel, 1) 'total cost
@@ -142,7 +142,7 @@ Partial Module MOD_COST
                 End Try
 
                 S(1, j0) = Utim
-                S(2, j0) = Math.Round(SC.Qwall_Steel_L, 1) 'volume input in tons
+                S(2, j0) = Math.Round(SC.Qwall_Steel_W, 1) 'volume input in tons
                 S(3, j0) = Math.Round(SC.Cwall_MAT_Steel, 1) 'material cost
                 S(4, j0) = Math.Round(SC.Cwall_INST_Steel, 1) 'installation cost
                 S(5, j0) = Math.Round(SC.Cwall_MAT_Steel + SC.Cwall_INST_Steel, 1) 'total cost
@@ -206,7 +206,7 @@ Partial Module MOD_COST
                 End Try
 
                 S(1, j0) = Utim
-                S(2, j0) = Math.Round(SC.Qwall_Steel_L, 1) 'volume input in tons
+                S(2, j0) = Math.Round(SC.Qwall_Steel_W, 1) 'volume input in tons
                 S(3, j0) = Math.Round(SC.Cwall_MAT_Steel, 1) 'material cost
                 S(4, j0) = Math.Round(SC.Cwall_INST_Steel, 1) 'installation cost
                 S(5, j0) = Math.Round(SC.Cwall_MAT_Steel + SC.Cwall_INST_Steel, 1) 'total cost
