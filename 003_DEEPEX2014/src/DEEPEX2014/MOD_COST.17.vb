@@ -232,7 +232,8 @@ Partial Module MOD_COST
             Try
                 ' ToOADate differences are in days, so this is the stage's cost per day, spread
                 ' evenly over the stage.
-                yTT(iSTAGE) = cT(iSTAGE) / (ST(iSTAGE).Stage_EndDate.ToOADate - ST(iSTAGE).Stage_StartDate.ToOADate)
+                Dim StageDays As Double = ST(iSTAGE).Stage_EndDate.ToOADate - ST(iSTAGE).Stage_StartDate.ToOADate
+                yTT(iSTAGE) = If(StageDays = 0, 0.0, cT(iSTAGE) / StageDays)
             Catch ex As Exception
                 yTT(iSTAGE) = 0.0
             End Try
