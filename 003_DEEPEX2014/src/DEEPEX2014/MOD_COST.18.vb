@@ -19,7 +19,7 @@ Module MOD_COST
         ' P_MOB holds a percentage, not a fraction: 5.5 prints as "5.5%". Concatenating a Double
         ' with & uses the current culture, so the decimal separator can be a comma.
         If C.Include_MOB = True Then Cost_SummaryAssumptionsString += "Cost estimate includes mobilization at " & C.P_MOB & "%" & vbCrLf
-        If C.Include_Over = True Then Cost_SummaryAssumptionsString += "Cost estimate includes overhead and profit at " & C.P_Over & vbCrLf
+        If C.Include_Over = True Then Cost_SummaryAssumptionsString += "Cost estimate includes overhead and profit at " & C.P_Over & "%" & vbCrLf
         If C.Include_Cont = True Then Cost_SummaryAssumptionsString += "Cost estimate includes contigency at " & C.P_Cont & "%" & vbCrLf
         ' M_Global is printed as a bare multiplier. At 1.0 it leaves costs unchanged.
         If C.Include_MGlobal = True Then Cost_SummaryAssumptionsString += "Global cost multiplier used at m= " & C.M_Global & vbCrLf
