@@ -40,6 +40,7 @@ Partial Module MOD_COST
                 TOTAL = TOTAL & MyLine & vbCrLf
             Loop
             TotalLength = TOTAL.Length
+            FileClose(FileNum)
         Catch ex As Exception
             ' On any open or read failure nothing below runs. C, tempCUR and MyI are left as the
             ' caller passed them, and control goes straight to the close at L2.
