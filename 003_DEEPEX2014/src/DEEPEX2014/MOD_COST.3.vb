@@ -37,6 +37,7 @@ Partial Module MOD_COST
                 MyText = (MyText + MyR) & vbCrLf
             Loop
             TextLength = MyText.Length
+            FileSystem.FileClose(F1)
 
         Catch exc As Exception
 
@@ -540,8 +541,8 @@ Partial Module MOD_COST
 
     ''' <summary>
     ''' Turns C into the general cost text and writes it to FileLocation2. OpenMode.Output creates
-    ''' or truncates the file. Any open or write error is swallowed, so the caller gets no sign that
-    ''' the file was not saved. File number 249 must not be open elsewhere when this runs.
+    ''' or truncates the file. Any open or write error closes the file and is shown in a message
+    ''' box. File number 249 must not be open elsewhere when this runs.
     ''' </summary>
     Public Sub Save_Default_GeneralCost(ByRef C As COST, ByVal FileLocation2 As String, ByRef tempCUR As Currency, ByRef MyI As Integer, ByRef DIVS As String,
                                         ByRef P3 As Project3D_Deep)
@@ -555,6 +556,8 @@ Partial Module MOD_COST
             FileSystem.PrintLine(F1, str)
             FileSystem.FileClose(F1)
         Catch exc As Exception
+            FileSystem.FileClose(F1)
+            MsgBox("FILE NOT SAVED:" & FileLocation2)
 
         End Try
 
@@ -573,6 +576,8 @@ Partial Module MOD_COST
             FileSystem.PrintLine(F1, str)
             FileSystem.FileClose(F1)
         Catch exc As Exception
+            FileSystem.FileClose(F1)
+            MsgBox("FILE NOT SAVED:" & FileLocation2)
 
         End Try
 
@@ -601,6 +606,8 @@ Partial Module MOD_COST
             FileSystem.PrintLine(F1, str)
             FileSystem.FileClose(F1)
         Catch exc As Exception
+            FileSystem.FileClose(F1)
+            MsgBox("FILE NOT SAVED:" & FileLocation2)
 
         End Try
 
