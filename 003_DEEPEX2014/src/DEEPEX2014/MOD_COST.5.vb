@@ -396,11 +396,15 @@ Partial Module MOD_COST
 
         Catch ex As Exception
             ' j counts finished rows. The message only shows when opening, reading or the first
-            ' row fails, including an empty file where Line stays Nothing. Later failures stop
-            ' silently and keep the rows already read.
+            ' row fails, including an empty file where Line stays Nothing. Later failures keep
+            ' the rows already read and report the row where reading stopped.
             If j = 0 Then
 
                 MsgBox("Cost Database not Found." & FileLocation)
+
+            Else
+
+                MsgBox("Cost Database could not be read past row " & CStr(j) & ". " & FileLocation & vbCrLf & ex.Message)
 
             End If
         Finally
