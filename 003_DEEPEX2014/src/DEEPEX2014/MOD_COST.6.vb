@@ -82,11 +82,12 @@ Partial Module MOD_COST
             Next
 
         Catch ex As Exception
-            ' The message shows only if no line was completed. A failure later on is silent, and
-            ' CR keeps the rows parsed so far.
+            ' If no line was completed the file is reported as not found. A failure later on is
+            ' reported with the line number, and CR keeps the rows parsed so far.
             If JJ = 0 Then
                 MsgBox("Cost Database not Found." & S)
-
+            Else
+                MsgBox("Cost Database could not be read at line " & (JJ + 1) & ". " & S & vbCrLf & ex.Message)
             End If
         Finally
             ' File number 1 is the same value as FileNum.
