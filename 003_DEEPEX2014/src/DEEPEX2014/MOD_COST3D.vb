@@ -292,7 +292,7 @@ Module MOD_COST3D
             S(24, I) = cost_des
             S(25, I) = ConcreteV_DES
             S(26, I) = cost_des
-            S(27, I) = cost_des
+            S(27, I) = ConcreteV_DES
             S(28, I) = cost_des
             S(29, I) = ConcreteV_DES
             S(30, I) = cost_des
@@ -731,15 +731,15 @@ L0:
             Dim WallLength, WallSegmentLength As Double
             DSIND = WP.DS_Index
             WALLid = WP.W_Index
+            If WS.UseCustomDS Then
+                DSIND = WS.DSindex
+                WALLid = WS.WallIndex
+            End If
             ' The stage is clamped to the design section's stage count and to its staging list, so
             ' that S(MyN) below stays in range.
             MyN = Math.Min(MyN1, DS(DSIND).GetNumberOfStages())
             MyN = Math.Min(MyN, DS(DSIND).Staging(0).S.Count - 1)
             If MyN > DS(DSIND).Staging(0).S.Count - 1 Then MyN = DS(DSIND).Staging(0).S.Count - 1
-            If WS.UseCustomDS Then
-                DSIND = WS.DSindex
-                WALLid = WS.WallIndex
-            End If
             WallLength = DS(DSIND).MyWall(WALLid).L
             WallSegmentLength = ReturnWallSegmentLength(WS, NN, NV)
 
@@ -785,8 +785,8 @@ L0:
                     ' secondary-pile flag. That flag drops tremie volumes and changes the concrete
                     ' and rebar quantities.
                     If ItemTemplateIndex > 0 Then isDoublePile = True
-                    Calculate_WallItem_Quantities(WALLSECS(WALLIDX), SCI, C, B(BIND), P3.GeneralInfo, Hexc, Nothing, ItemLen, isDoublePile, ItemTop, ItemBot, P3)
-                    CalculateIndividualWallCosts(Minst, Mmat, WALLSECS(WALLIDX), C, SCI, P3.GeneralInfo, Nothing, False, ItemLen)
+                    Calculate_WallItem_Quantities(ItemWall, SCI, C, B(BIND), P3.GeneralInfo, Hexc, Nothing, ItemLen, isDoublePile, ItemTop, ItemBot, P3)
+                    CalculateIndividualWallCosts(Minst, Mmat, ItemWall, C, SCI, P3.GeneralInfo, Nothing, False, ItemLen)
                     COST_Add_WallQuantities(SC, SCI)
                     COST_Add_WallStageCost(SC, SCI)
                 Next
@@ -1113,10 +1113,10 @@ L0:
 
             Dim ZMIN As Double = S3.Zuser(J)
             For I = 0 To J
-                ZMIN = Math.Min(ZMIN, S3.Zuser(J))
+                ZMIN = Math.Min(ZMIN, S3.Zuser(I))
             Next
 
-            L = S3.Zuser(0) - S3.Zuser(J)
+            L = S3.Zuser(0) - ZMIN
 
             Ar = Surface3Darea(S3, PER, NN, NV)
             VolS = Ar * L
@@ -1247,9 +1247,9 @@ NOROCK:     LrockToZ = LROCK
             If STC Is Nothing Then Exit Sub
             Dim I As Integer
             Dim N As Integer = STC.GetUpperBound(0)
-            ' Stage 0 is passed as both the previous and the current stage, so it has no
-            ' predecessor. Its totals become its own cost plus whatever totals it already holds.
-            Add_ExcavationCostTotals(STC(0), STC(0))
+            ' Stage 0 has no predecessor, so an empty stage is passed as the previous stage. Its
+            ' totals become its own cost.
+            Add_ExcavationCostTotals(New StageCost, STC(0))
             If N > 0 Then
                 For I = 1 To N
                     Add_ExcavationCostTotals(STC(I - 1), STC(I))
@@ -1263,12 +1263,12 @@ NOROCK:     LrockToZ = LROCK
         ''' </summary>
         Private Sub Add_ExcavationCostTotals(ByRef STC1 As StageCost, ByRef STC2 As StageCost)
             STC2.Cexc_BackMT = STC2.Cexc_BackM + STC1.Cexc_BackMT
-            STC2.Cexc_BackIT = STC2.Cexc_BackI + STC1.Cexc_BackI
-            STC2.Cexc_BackT = STC2.Cexc_Back + STC1.Cexc_Back
+            STC2.Cexc_BackIT = STC2.Cexc_BackI + STC1.Cexc_BackIT
+            STC2.Cexc_BackT = STC2.Cexc_Back + STC1.Cexc_BackT
             STC2.Cexc_CompT = STC2.Cexc_Comp + STC1.Cexc_CompT
             STC2.Cexc_SoilT = STC2.Cexc_Soil + STC1.Cexc_SoilT
             STC2.Cexc_RockT = STC2.Cexc_Rock + STC1.Cexc_RockT
-            STC2.Cexc_ContT = STC2.Cexc_ContT + STC1.Cexc_ContT
+            STC2.Cexc_ContT = STC2.Cexc_Cont + STC1.Cexc_ContT
             STC2.Cexc_HaulT = STC2.Cexc_Haul + STC1.Cexc_HaulT
             STC2.CexcT = STC2.Cexc + STC1.CexcT
         End Sub
@@ -1525,11 +1525,11 @@ L0:
                 Else
                     NPUMPS = NWIDE / C.C_WTR.Pumps_Nwell
                     If NWIDE > 0 Then
-                        ' When wells exist, the pump count from the division is replaced by the
-                        ' well count, with a minimum of 1. It is then rounded up: assigning to the
+                        ' When wells exist, the pump count from the division is kept, with a
+                        ' minimum of 1. It is then rounded up: assigning to the
                         ' Integer BC rounds the value, any difference flags a fraction, and Int(x
                         ' + 1) gives the ceiling. So 4.3 becomes 5.
-                        NPUMPS = Math.Max(NWIDE, 1.0#)
+                        NPUMPS = Math.Max(NPUMPS, 1.0#)
                         BC = NPUMPS
                         If BC <> NPUMPS Then NPUMPS = Int(NPUMPS + 1)
                     End If
@@ -1539,7 +1539,7 @@ L0:
                     ACNPUMPS = Math.Max(NPUMPS, 1.0#)
                     If ACNPUMPS > 0 Then
                         BC = ACNPUMPS
-                        If BC <> NPUMPS Then ACNPUMPS = Int(ACNPUMPS + 1)
+                        If BC <> ACNPUMPS Then ACNPUMPS = Int(ACNPUMPS + 1)
                     End If
                 End If
             End If
@@ -1632,7 +1632,7 @@ L0:
                         AcStageD += ST(II).Stage_Duration
                     Next
                     If MyN > MN Then
-                        For II = MN To MyN
+                        For II = MN + 1 To MyN
                             AcStageD += ST(MN).Stage_Duration
                         Next
                     End If
@@ -1651,8 +1651,8 @@ L0:
             ' over every surface added into the same stage.
             STC.Cwtr_Pumps_I = Acdt_P_I
             STC.Cwtr_Pumps_IT += STC.Cwtr_Pumps_I
-            STC.Cwtr += STC.Cwtr_Wells_INST + STC.Cwtr_Wells_MAT + STC.Cwtr_Pumps_I
-            STC.Cwtr_T += STC.Cwtr
+            STC.Cwtr += Acwells_I + Acwell_MAT + STC.Cwtr_Pumps_I
+            STC.Cwtr_T = STC.Cwtr
         End Sub
 
         ''' <summary>
@@ -1930,7 +1930,7 @@ L0:
                         ' This is the rebar area per unit slab width from the slab's Ast and width
                         ' Bf. Multiplying by the slab area, Mties and FconBar gives the slab's
                         ' rebar weight.
-                        Apernode(I) = (P3.Slabs(SP(I).SL_Index).RSbot(0).Ast + P3.Slabs(SP(I).SL_Index).RSbot(0).Ast) * 2 / (P3.Slabs(SP(I).SL_Index).Bf * P3.GeneralInfo.ConvDX)
+                        Apernode(I) = (P3.Slabs(SP(I).SL_Index).RSbot(0).Ast + P3.Slabs(SP(I).SL_Index).RStop(0).Ast) * 2 / (P3.Slabs(SP(I).SL_Index).Bf * P3.GeneralInfo.ConvDX)
                         RebarW(I) = Apernode(I) * A(I) * C.C_SLB.Mties * FconBar
                         RebarW(I) *= Active(I)
                         Acrebw += RebarW(I)
@@ -2083,8 +2083,8 @@ L0:
                         STC.Cslab_INST_Conc += AcVcon * C.C_SLB.C_INST * C.C_SLB.Mtop * Minst
                         STC.Cslab_INST_Rebar += Acrebw * C.C_SLB.R_INST * C.C_SLB.Mtop * Minst
                     Else
-                        STC.Cslab_INST_Conc = AcVcon * C.C_SLB.C_INST * Minst
-                        STC.Cslab_INST_Rebar = Acrebw * C.C_SLB.R_INST * Minst
+                        STC.Cslab_INST_Conc += AcVcon * C.C_SLB.C_INST * Minst
+                        STC.Cslab_INST_Rebar += Acrebw * C.C_SLB.R_INST * Minst
                     End If
                 Else
                     Dim CC_IN As Double
