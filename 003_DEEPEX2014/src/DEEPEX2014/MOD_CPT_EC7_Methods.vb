@@ -50,7 +50,7 @@ Public Class CPT_EC7_Method
             Case 5 ' CFA
                 alphaP = 8 / 10
             Case 6 ' Jettyed
-                alphaP = 88 / 10
+                alphaP = 88 / 100
             Case 2 'DD
                 alphaP = 10 / 10
         End Select
