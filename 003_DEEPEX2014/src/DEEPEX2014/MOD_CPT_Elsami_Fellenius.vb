@@ -81,13 +81,13 @@ Module MOD_CPT_Elsami_Fellenius
 
         Function SoilProfile(fs As Double, ByRef qe As Double, ByRef MyI As ProjectInformation) As Integer
             ' The classification lines expect fs in kPa and qe in MPa. UnitSystem 2 inputs pass as
-            ' they are, others are rescaled, and qe is additionally scaled by 0.001.
+            ' they are, others are rescaled, and qe is always scaled by 0.001.
             Dim SfsKPA As Double = fs
-            Dim SqeMPA As Double = qe
+            Dim SqeMPA As Double = qe * 0.001
             If (MyI.UnitSystem <> 2) Then
                 'using english or mm-ton-S system
                 SfsKPA *= MOD_UnitConversions.UnitConvert(MyI.UnitSystem - 1).S / MOD_UnitConversions.UnitConvert(1).S
-                SqeMPA *= 0.001 * MOD_UnitConversions.UnitConvert(MyI.UnitSystem - 1).S / MOD_UnitConversions.UnitConvert(1).S
+                SqeMPA *= MOD_UnitConversions.UnitConvert(MyI.UnitSystem - 1).S / MOD_UnitConversions.UnitConvert(1).S
             End If
             Dim soilProfileTMP As Integer = SoilProfiling(SfsKPA, SqeMPA)
 
