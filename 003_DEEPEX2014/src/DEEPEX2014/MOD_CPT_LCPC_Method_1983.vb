@@ -96,10 +96,9 @@ Module MOD_CPT_LCPC_Method_1983
                     End If
                 Case 2 'driven
                     PileGroupTMP = SideGroup_IIA
-                    ' Every driven material except timber falls back to IB, so only timber driven
-                    ' piles reach IIA.
-                    If (PILEMAT_EXT <> 2) Then
-                        PileGroupTMP = SideGroup_IB
+                    ' The only caller passes 2 for a steel casing or steel tube, the steel-driven group.
+                    If (PILEMAT_EXT = 2) Then
+                        PileGroupTMP = SideGroup_IIB
                     End If
                 Case Else
 
