@@ -743,8 +743,10 @@ Module MOD_CPT_PileMethods
         End Sub
         Public Sub SetTipFrom_LCPC_Chalk_GroupII()
             Name = "LCPC method Chalk"
-            PileType.Add(1)
-            PileType.Add(3)
+            PileType.Add(2)
+            PileType.Add(4)
+            PileType.Add(6)
+            PileType.Add(5)
             SoilTypes.Add(4)
             IsTip = True
             Dim C As New CPT_Equation_Parameters
@@ -904,6 +906,7 @@ Module MOD_CPT_PileMethods
         Public Sub SetSideFrom_LCPC_Clays_GroupIIA()
             Name = "LCPC method clays"
             PileType.Add(2)
+            SoilTypes.Add(1)
 
             Dim C As New CPT_Equation_Parameters
             C.IsRelatedTo = New System.Collections.Generic.List(Of Integer)
@@ -973,9 +976,9 @@ Module MOD_CPT_PileMethods
             CapMethods.Add(C)
         End Sub
         Public Sub SetSideFrom_LCPC_SILT_GroupIB()
-            Name = "LCPC method clays"
+            Name = "LCPC method Silt"
             PileType.Add(3)
-            SoilTypes.Add(1)
+            SoilTypes.Add(2)
 
             Dim C As New CPT_Equation_Parameters
             C.IsRelatedTo = New System.Collections.Generic.List(Of Integer)
@@ -1003,6 +1006,7 @@ Module MOD_CPT_PileMethods
         Public Sub SetSideFrom_LCPC_SILT_GroupIIA()
             Name = "LCPC method SILT"
             PileType.Add(2)
+            SoilTypes.Add(2)
 
             Dim C As New CPT_Equation_Parameters
             C.IsRelatedTo = New System.Collections.Generic.List(Of Integer)
@@ -1012,10 +1016,10 @@ Module MOD_CPT_PileMethods
             CapMethods.Add(C)
         End Sub
         Public Sub SetSideFrom_LCPC_SILT_GroupIIB()
-            Name = "LCPC method clays"
+            Name = "LCPC method SILT"
             ' soft dredge silts 
             PileType.Add(2)
-            SoilTypes.Add(1)
+            SoilTypes.Add(2)
             Dim C As New CPT_Equation_Parameters
             C.IsRelatedTo = New System.Collections.Generic.List(Of Integer)
             C.IsRelatedTo.Add(IsRelatedTo_qc)
@@ -1202,6 +1206,7 @@ Module MOD_CPT_PileMethods
         Public Sub SetSideFrom_LCPC_CHALK_GroupIIA()
             Name = "LCPC method chalk"
             PileType.Add(2)
+            SoilTypes.Add(4)
             Dim C As New CPT_Equation_Parameters
             C.IsRelatedTo = New System.Collections.Generic.List(Of Integer)
             C.IsRelatedTo.Add(IsRelatedTo_qc)
@@ -1223,9 +1228,9 @@ Module MOD_CPT_PileMethods
             CapMethods.Add(C)
         End Sub
         Public Sub SetSideFrom_LCPC_CHALK_GroupIIB()
-            Name = "LCPC method clays"
+            Name = "LCPC method chalk"
             PileType.Add(2)
-            SoilTypes.Add(1)
+            SoilTypes.Add(4)
             Dim C As New CPT_Equation_Parameters
             C.IsRelatedTo = New System.Collections.Generic.List(Of Integer)
             C.IsRelatedTo.Add(IsRelatedTo_qc)
