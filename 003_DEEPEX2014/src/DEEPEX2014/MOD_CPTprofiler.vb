@@ -51,9 +51,9 @@ Module MOD_CPTprofiler
 			Next
 
 			'Check similar CPT and match
-			Dim TOL As Double = 0.025
-			Dim G_TOL As Double = 1.25
-			Dim FR_TOL As Double = 0.1
+			Dim TOL As Double = MATCH_TOL_GAMMA
+			Dim G_TOL As Double = MATCH_TOL_DEG
+			Dim FR_TOL As Double = MATCH_TOL_SU
 			Dim DEG_TOL As Double = -1
 			Dim MatchedLayers As New List(Of CPTmatchLayer)
 			' Greedy grouping: each unmatched layer of one CPT seeds a group and takes every
@@ -84,7 +84,7 @@ Module MOD_CPTprofiler
 				Next
 			Next
 			'
-			If CPa.GetUpperBound(0) > 0 Then
+			If CPa.GetUpperBound(0) >= 0 Then
 				Dim cpi As Integer = CPa.GetUpperBound(0)
 				For i2 = 0 To CPa(cpi).c.Count - 1
 					If Not CPa(cpi).IsMatched(i2) Then
@@ -261,7 +261,7 @@ Module MOD_CPTprofiler
 			SetFromCPTlog(C, MyI, False, True, True)
 			Dim SLProfiles As New List(Of CPTprofiler)
 			SetSimilarSoilTypeLayers(SLProfiles, MyI)
-			If Not SLProfiles.Count > 0 Then Return Nothing
+			If Not SLProfiles.Count > 0 Then Return SLProfiles
 			' The default minimum layer thickness depends on the unit system, and a positive
 			' HlayerMax overrides it.
 			Dim Hmax As Double = 1
@@ -571,16 +571,16 @@ Module MOD_CPTprofiler
 				M.StartDepth = SL1.StartDepth
 				M.EndDepth = SL2.EndDepth
 			Else
-				M.CP.AddRange(SL2.CP)
-				ek = SL2.CP(SL2.CP.Count - 1).EndDepth
-				For I01 = 0 To SL1.CP.Count - 1
-					If SL1.CP(I01).StartDepth <= ek Then
-						M.CP.Add(SL1.CP(I01))
+				M.CP.AddRange(SL1.CP)
+				ek = SL1.CP(SL1.CP.Count - 1).EndDepth
+				For I01 = 0 To SL2.CP.Count - 1
+					If SL2.CP(I01).StartDepth >= ek Then
+						M.CP.Add(SL2.CP(I01))
 					End If
 				Next
 
-				M.StartDepth = SL2.StartDepth
-				M.EndDepth = SL1.EndDepth
+				M.StartDepth = SL1.StartDepth
+				M.EndDepth = SL2.EndDepth
 			End If
 			If ResetAverage Then
 				M.AverageSL = M.SetAverageSoilProperties(MyI)
@@ -727,6 +727,7 @@ Module MOD_CPTprofiler
 				CP(I01).Copy(c)
 				NEWcp.CP.Add(c)
 			Next
+			NEWcp.ResetDepths()
 			NEWcp.AverageSL = NEWcp.SetAverageSoilProperties(MyI)
 			Return NEWcp
 		End Function
@@ -839,8 +840,9 @@ Module MOD_CPTprofiler
 			SL.c = Math.Max(SL.c, 0)
 
 			If SL.SoilType = 1 Then
+				Dim Su0 As Double = SL.Su
 				SL.Su = CDbl(xAtCumulativeDensityFunction(SL.Su, MySL.VAR_Su, RP))
-				SL.Su = Math.Max(SL.Su, SL.Su / 3) 'in KPA
+				SL.Su = Math.Max(SL.Su, Su0 / 3) 'in KPA
 			End If
 
 			SL.E = CDbl(xAtCumulativeDensityFunction(SL.E, MySL.VAR_E, RP))
