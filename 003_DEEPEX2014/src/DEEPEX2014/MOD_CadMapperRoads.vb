@@ -150,7 +150,7 @@ Public Module MOD_CadMapperRoads
                                 startingangle = -500
                             End If
                         End If
-                        getroadfromlists(endroad, connectionij(1), connectionij(0), notallowedconnection, startingangle)
+                        AppendRoadPoints(endroad, getroadfromlists(Roads(connectionij(1)), connectionij(1), connectionij(0), notallowedconnection, startingangle))
                     Else
                         endroad.BaseEL = Inputroad.BaseEL
                         endroad.Draw = Inputroad.Draw
@@ -167,7 +167,7 @@ Public Module MOD_CadMapperRoads
                                 startingangle = -500
                             End If
                         End If
-                        getroadfromlists(endroad, connectionij(1), connectionij(0), notallowedconnection, startingangle)
+                        AppendRoadPoints(endroad, getroadfromlists(Roads(connectionij(1)), connectionij(1), connectionij(0), notallowedconnection, startingangle))
                     End If
                 End If
             Next
@@ -178,6 +178,14 @@ Public Module MOD_CadMapperRoads
             End If
 
         End Function
+        Private Sub AppendRoadPoints(ByVal target As Road, ByVal nextroad As Road)
+            If nextroad.RoadPoints.Count = 0 Then Exit Sub
+            Dim points As New List(Of NODE)(nextroad.RoadPoints)
+            If target.RoadPoints.Count > 0 AndAlso Node_Distance(target.RoadPoints(target.RoadPoints.Count - 1), points(points.Count - 1)) < Node_Distance(target.RoadPoints(target.RoadPoints.Count - 1), points(0)) Then
+                points.Reverse()
+            End If
+            target.RoadPoints.AddRange(points)
+        End Sub
 
         ''' <summary>
         ''' Returns True when the two segments point the same way modulo π within 2°, or when the
@@ -200,12 +208,13 @@ Public Module MOD_CadMapperRoads
         ''' within the default 2°.
         ''' </summary>
         Public Shared Function compareangles(ByRef angle1 As Double, ByRef angle2 As Double, Optional tolerance As Double = 2) As Boolean
-            Dim angle1_1 As Double = angle1 Mod Math.PI          'converting angle to correct angle between few angles that have compatible angles but different iteration.
-            Dim angle2_2 As Double = angle2 Mod Math.PI          'converting angle to correct angle between few angles that have compatible angles but different iteration.
-            ' Mod keeps the sign of the dividend, so -10° stays -0.175 rad while 170° stays 2.967
-            ' rad. Their difference is about π, so they do not match even though they describe the
-            ' same line.
+            Dim angle1_1 As Double = ((angle1 Mod Math.PI) + Math.PI) Mod Math.PI          'converting angle to correct angle between few angles that have compatible angles but different iteration.
+            Dim angle2_2 As Double = ((angle2 Mod Math.PI) + Math.PI) Mod Math.PI          'converting angle to correct angle between few angles that have compatible angles but different iteration.
+            ' Mod keeps the sign of the dividend, so π is added and Mod applied again to bring both
+            ' angles into 0..π. -10° then becomes 170° and matches 170°, and angles on either side
+            ' of 0 and π are compared across that boundary.
             Dim modAngle As Double = Math.Abs(angle1_1 - angle2_2)
+            modAngle = Math.Min(modAngle, Math.PI - modAngle)
             If modAngle <= tolerance * Math.PI / 180 Then
                 Return True
             End If
@@ -253,7 +262,7 @@ Public Module MOD_CadMapperRoads
             ' unchanged.
             Select Case MyI.UnitSystem
                 Case 1
-                    U.L = 0.304
+                    U.L = 0.3048
                     b = True
                 Case 2
                     U.L = 3.28084
@@ -277,13 +286,13 @@ Public Module MOD_CadMapperRoads
 
                     ' A missing file throws, and that is expected here, so the error is ignored.
                     Try
-                        My.Computer.FileSystem.DeleteFile(filedirectory + ".ROADS")
+                        My.Computer.FileSystem.DeleteFile(filedirectory + ".DEEPROADS")
                     Catch ex As Exception
                         '  File Do Not Exist
                     End Try
 
                     ' SaveToXML closes the writer, which also closes the file.
-                    Dim wn As New XmlTextWriter(filedirectory + "ROADS", System.Text.Encoding.UTF8)
+                    Dim wn As New XmlTextWriter(filedirectory + ".DEEPROADS", System.Text.Encoding.UTF8)
 
                     SaveToXML(wn)
                 Else
@@ -690,6 +699,7 @@ roadsfromATOB:
                             canadd = True
 
                             For k = 0 To ConnectionBIntersectionList.Count - 1
+                                canadd = True
                                 For l = 0 To fromAtoBlists.Count - 1
                                     For m = 0 To fromAtoBlists(l).Count - 1
 
@@ -700,18 +710,18 @@ roadsfromATOB:
                                     Next
 
                                 Next
-                                If canadd = False Then
+                                If canadd = True Then
+                                    connectionIndex = New List(Of Integer)
                                     For l = 0 To theRoad.Count - 1
                                         connectionIndex.Add(theRoad(l))
 
                                     Next
                                     connectionIndex.Add(ConnectionBIntersectionList(k))
-
+                                    CadMapperRoadsConnectionList.Add(connectionIndex)
                                 End If
 
                             Next
 
-                            CadMapperRoadsConnectionList.Add(connectionIndex)
 
                         End If
                     End If
@@ -729,6 +739,7 @@ roadsfromATOB:
                             Dim connectionIndex As New List(Of Integer)
                             canadd = True
                             For k = 0 To ConnectionAIntersectionList.Count - 1
+                                canadd = True
                                 For l = 0 To fromAtoBlistA.Count - 1
                                     For m = 0 To fromAtoBlistA(l).Count - 1
 
@@ -739,17 +750,17 @@ roadsfromATOB:
                                     Next
 
                                 Next
-                                If canadd = False Then
+                                If canadd = True Then
+                                    connectionIndex = New List(Of Integer)
                                     For l = 0 To theRoad.Count - 1
                                         connectionIndex.Add(theRoad(l))
 
                                     Next
                                     connectionIndex.Add(ConnectionAIntersectionList(k))
-
+                                    CadMapperRoadsConnectionList2.Add(connectionIndex)
                                 End If
 
                             Next
-                            CadMapperRoadsConnectionList2.Add(connectionIndex)
 
                         End If
                     End If
@@ -1164,7 +1175,7 @@ routesfound:
                             intersectionRoadAtoAb.Add(intersectionB(m))
                         Next
 
-                        ResultsAB = GetIfRoadsIntersectionPoint(RoadIndexA, foundA(iN_sync))
+                        ResultsAB = GetIfRoadsIntersectionPoint(RoadIndexB, foundB(isync))
                         Dim intersectionA As New List(Of NODE)
                         Dim returnnodesAAbtoA As New List(Of NODE)
                         intersectionA = GetIntermidiatepointsfromroads(foundBIntersectionListnodes(isync), ResultsAB(0), Me.Roads(foundB(isync)))
@@ -1445,7 +1456,7 @@ stopfunction:
 
             Dim readPolylinesList As New List(Of CalnotoCad.sPolylineType)
             importdxf.importEntities(tempobc, doc, "Model")
-            If FilterByLayerName = True Then
+            If FilterByLayerName = False Then
                 For Each foundPolyline In tempobc.polylines
                     readPolylinesList.Add(foundPolyline)
 
@@ -1508,8 +1519,8 @@ stopfunction:
                 tmproad.RoadPoints = verticesdraw
                 ' ImportFromDXF sets RoadPoints again from latlngnodelist, so the road keeps
                 ' project coordinates and not the map-control points assigned just above.
-                tmproad.ImportFromDXF(p3.GeneralInfo, p3, latlngnodelist, verticesdraw)
                 tmproad.RoadType = Road.RoadType
+                tmproad.ImportFromDXF(p3.GeneralInfo, p3, latlngnodelist, verticesdraw)
                 If tmproad.RoadPoints.Count > 1 Then
                     Roadlist.Add(tmproad)
                 End If
@@ -1744,6 +1755,7 @@ stopfunction:
                             bIsOK = False
                         Else
 
+                            myx = xPreviousA
                             myY = myC * xPreviousA + myD
                             If yPreviousB < myY And myY < yPosB Or yPreviousB > myY And myY > yPosB Then
                                 Dim tmpNode As New NODE(False)
@@ -1764,7 +1776,8 @@ stopfunction:
                             bIsOK = False
                         Else
 
-                            myY = myC * xPosB + myD
+                            myx = xPosB
+                            myY = myA * xPosB + myB
                             If yPreviousA < myY And myY < yPosA Or yPreviousA > myY And myY > yPosA Then
                                 Dim tmpNode As New NODE(False)
                                 tmpNode.X = myx
@@ -2364,7 +2377,6 @@ stopfunction:
                                         If canadd Then
                                             Stationcontinue = True
                                             currentroutine.Add(stationIterator)
-                                            addedlistsecondEnd.Add(currentroutine)
                                             currentroutine = linearEndConstruction(indexofroutine)
 
                                         End If
@@ -2597,7 +2609,7 @@ continueaftercompletering:
                     indexConnectionsList.Add(tmpstations)
                 End If
             End If
-            If connectionStationIndex > -1 And currentEndIndex = -1 Then
+            If canadd = True And currentEndIndex = -1 Then
 
 
                 Dim tmpindexConnections As New indexConnections
@@ -2612,7 +2624,7 @@ continueaftercompletering:
 
                     tmpindexConnections.endindexes.Add(tmpendindexes)
                 End If
-                indexConnectionsList(connectionStationIndex).indexConnections.Add(tmpindexConnections)
+                indexConnectionsList(currentAngle).indexConnections.Add(tmpindexConnections)
                 currentEndIndex = -1
             End If
 
