@@ -408,6 +408,7 @@ Public Module MOD_Compaction_Pressures
                     End If
                 End While
             Catch ex As Exception
+                MsgBox("Could not read compactor data from " & fname & ": " & ex.Message, MsgBoxStyle.Exclamation)
             End Try
             Try : FileClose(MF) : Catch ex As Exception : End Try
         End Sub
