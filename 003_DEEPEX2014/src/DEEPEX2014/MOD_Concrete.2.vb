@@ -185,9 +185,9 @@ Partial Module MOD_Concrete
             'gross moment of inertia
             Ig = I_rect(S.Bf, S.H)
 
-            ' Mcr = fr·Ig/(H/2), with fr = 7.5√fc in psi divided by 1000 to get ksi. Fc = 4 gives
+            ' Mcr = fr·Ig/(H/2)/12 in kip-ft, with fr = 7.5√fc in psi divided by 1000 to get ksi. Fc = 4 gives
             ' fr ≈ 0.474 ksi.
-            Mcrack = Ig * Sqrt(S.Fc * 1000) * 7.5 / ((1000 * S.H) / 2)
+            Mcrack = Ig * Sqrt(S.Fc * 1000) * 7.5 / ((1000 * S.H) / 2) / 12
             If Abs(M) <= Mcrack Then
                 Temp = Ig
             Else
@@ -336,7 +336,7 @@ Partial Module MOD_Concrete
         Dim d1, d2, H, B, n, c1, c2, A, a1, a2, a3 As Double
         d1 = S.RStop(0).C
         d2 = S.RSbot(0).C
-        H = S.H - d2
+        H = S.H - d1
         B = S.Bf
         ' This mirrors I_RectCrackBot, with bottom bars as compression steel and top bars as
         ' tension steel.
@@ -381,7 +381,7 @@ Partial Module MOD_Concrete
 
         A1 = S.RStop(0).Ast * S.Fy
         A2 = S.RSbot(0).Ast * S.Fy
-        A_CP = 0.85 * S.H * S.Bf 'S.fc ignored in plastic centroid calc.
+        A_CP = 0.85 * S.Fc * S.H * S.Bf 'concrete force in plastic centroid calc.
         f_down = A1 + A_CP + A2
         ' Moments are taken about the bottom bar layer, so the plastic centroid is measured up
         ' from the bottom reinforcement. The bottom bars add no lever term.
@@ -467,7 +467,7 @@ Partial Module MOD_Concrete
             If P <> 0 Then
                 ' Eccentricity is in inches from M in kip-ft. With P = 0 and M ≠ 0, E keeps its
                 ' default of 0.
-                E = M / P * 12
+                E = m1 / p1 * 12
             ElseIf P = 0 And M = 0 Then
                 E = 0.0
             End If
@@ -750,9 +750,10 @@ Partial Module MOD_Concrete
 
                         Dim SSa As New ConcreteSection(0)
                         SS.Copy(SSa)
-                        ' The copy puts the bottom layer in the top position so the same routine
+                        ' The copy swaps the top and bottom layers so the same routine
                         ' handles the other face.
                         SSa.RStop(0) = SS.RSbot(0)
+                        SSa.RSbot(0) = SS.RStop(0)
                         atemp = 0.0
                         Dim e = 0.1
                         Pu = ConcretePure
@@ -892,7 +893,7 @@ Convert_Done:
             If OptionIncludeAxial = True Then
                 'Cap at mechanism failure type
                 'PER 5.8.3.4.2
-                If Nu >= (-0.02 * fc_Reference * BW_) Then
+                If Nu * 1000 >= (-0.02 * fc_Reference * BW_) Then
                     'Vu >= - Max(0.02*FC'*..., 0)
 
 
