@@ -508,7 +508,7 @@ L1:
                 For i = 0 To R.GetUpperBound(0)
 
                     ConcretePhi.RSbot(0).R = R(i)
-                    ConcretePhi.RSbot(0).Ast = ConcretePhi.RSbot(0).Ast * ConcretePhi.Bf / NSTEP
+                    ConcretePhi.RSbot(0).Ast = R(i).Ast * ConcretePhi.Bf / NSTEP
                     ' Bars across the section width. For example, Bf = 12 and NSTEP = 6 give 2.
                     ConcretePhi.RSbot(0).N = ConcretePhi.Bf / NSTEP
                     TMPDSI = TMPDSI + 1
@@ -643,7 +643,7 @@ L1:
                         MySP(nSP).PallSTR(i) = Math.Round(Pu / MyW, 2)
                         MySP(nSP).PultSTR(i) = Math.Round(Pu, 2)
                         MySP(nSP).Pall(i) = MySP(nSP).PallSTR(i)
-                        MySP(nSP).Pult(i) = MySP(nSP).PallSTR(i)
+                        MySP(nSP).Pult(i) = MySP(nSP).PultSTR(i)
                         MySP(nSP).PallGEO(i) = 0
                         MySP(nSP).PultGEO(i) = 0
                         MySP(nSP).StressCheck(i) = Rs
@@ -691,7 +691,8 @@ ENGLISH_USER_UNITS:
                 ' UnitConvert(1) afterwards.
                 ConcretePhi.ModifyUnits(UnitConvert(0), False)
 
-                If MySPI(nSP).UseCustomUnbraced Then L_slab = MySPI(nSP).LuV
+                If MySPI(nSP).UseCustomUnbraced Then L_slab = MySPI(nSP).LuV Else L_slab = MySPI(nSP).Lfree
+                Pi = MySPI(nSP).Fx(imax)
 
                 'PERFORM ENGLSH DESIGN - THEN CONVERT IF FEASIBLE SOLUTION
 
@@ -712,12 +713,12 @@ L1CONVERT_R10ENGLISH:
 
                 TMPDSI = -1
 
-                For NSTEP = Smin To Smax Step DS
+                For NSTEP = Smin / 2.54 To Smax / 2.54 Step DS / 2.54
 
                     For i = 0 To R.GetUpperBound(0)
 
                         ConcretePhi.RSbot(0).R = R(i)
-                        ConcretePhi.RSbot(0).Ast = ConcretePhi.RSbot(0).Ast * ConcretePhi.Bf / NSTEP
+                        ConcretePhi.RSbot(0).Ast = R(i).Ast * ConcretePhi.Bf / NSTEP
                         ConcretePhi.RSbot(0).N = ConcretePhi.Bf / NSTEP
                         TMPDSI = TMPDSI + 1
                         ReDim Preserve XU(TMPDSI), NFOUND(TMPDSI), YU(TMPDSI), NU(TMPDSI), RU(TMPDSI)
@@ -838,7 +839,7 @@ L1CONVERT_R10ENGLISH:
                             MySPI(nSP).PallSTR(i) = Math.Round(Pu / MyW, 2)
                             MySPI(nSP).PultSTR(i) = Math.Round(Pu, 2)
                             MySPI(nSP).Pall(i) = MySPI(nSP).PallSTR(i)
-                            MySPI(nSP).Pult(i) = MySPI(nSP).PallSTR(i)
+                            MySPI(nSP).Pult(i) = MySPI(nSP).PultSTR(i)
                             MySPI(nSP).PallGEO(i) = 0
                             MySPI(nSP).PultGEO(i) = 0
                             MySPI(nSP).StressCheck(i) = Rs
