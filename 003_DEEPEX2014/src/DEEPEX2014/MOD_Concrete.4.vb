@@ -564,7 +564,7 @@ Partial Module MOD_Concrete
 
                                 TempAsmax = Concrete_Asmax_Comp(0, CopySection)
 
-                                If (CopySection.RStop(0).Ast + CopySection.RStop(0).Ast) > TempAsmax Then
+                                If (CopySection.RStop(0).Ast + CopySection.RSbot(0).Ast) > TempAsmax Then
 
                                     bOK(I) = False
 
@@ -716,6 +716,10 @@ Partial Module MOD_Concrete
                             MyBars(I) = CopySection.RStop(0).R
 
 
+
+                            If C < CopySection.RStop(0).R.D * 2.5 Then
+                                bOK(I) = False : Continue For
+                            End If
 
                             TempAmin = Concrete_Amin(0, CopySection)
 
