@@ -313,7 +313,7 @@ REVIEW_AssumptionConcrete:
 
                         For rod = rodL To rodH
                             tempS.RStop(0).R = R(rod)
-                            tempS.RStop(0).N = Math.Round(Acircle / Sr, 0)
+                            tempS.RStop(0).N = Math.Round(Acircle / (Sr * UnitSchema.D), 0)
                             tempS.RStop(0).Ast = tempS.RStop(0).R.Ast * tempS.RStop(0).N
 
                             tempS.RSbot(0).Ast = 0.0
@@ -343,7 +343,7 @@ REVIEW_AssumptionConcrete:
 
                                 If InputM <> 0 Then
                                     'Find Max moment for CIRCULAR sections
-                                    MUDemand = CIRCOL_Mult(tempS, UnitSys, InputM, tempS.IsSpiral, tempS.Fy, tempS.Rv.Ast, E, PI0)
+                                    MUDemand = CIRCOL_Mult(tempS, 1, InputM, tempS.IsSpiral, tempS.Fy, tempS.Rv.Ast, E * UnitSchema.E, PI0)
 
                                     'get PU interaction based on current Moment
                                     PuDemand = InputM * MyFS
@@ -421,9 +421,8 @@ REVIEW_AssumptionConcrete:
                     End If
 
 
-                    ' Converts back to project units. This and the copy below run whether or not a
-                    ' candidate passed, so S receives the last section tried, including any added
-                    ' thickness.
+                    ' Converts back to project units. The copy below runs only when a candidate
+                    ' passed, so S changes only then.
                     Try
                         UnitSchema = DetermineUnitConvertor(UnitConvert(0), UnitConvert(MyI.UnitSystem - 1))
                         tempS.ModifyUnits(UnitSchema, False)
@@ -433,7 +432,7 @@ REVIEW_AssumptionConcrete:
                     End Try
 
                     Try
-                        tempS.Copy(S)
+                        If DidWork = True Then tempS.Copy(S)
                     Catch ex As Exception
                         MsgBox(ex.ToString, MsgBoxStyle.OkOnly, MyProgName & ": ERROR PASSING PARAMETERS TO PERMANENT SLABS")
                     End Try
@@ -544,6 +543,9 @@ REVIEW_AssumptionConcrete:
 
 
 
+        BP.Dispose()
+        DPATH.Dispose()
+
         'draw the vertical reinforcing bars
         If S.Sh > 0 And S.Rv.Ast > 0 And S.Sh > 3 * S.Rv.D Then
             DIA = S.Rv.D * SCL
@@ -582,6 +584,8 @@ REVIEW_AssumptionConcrete:
 
             End If
         End If
+
+        p.Dispose()
 
         'draw the horizontal reinforching bars
         For i = 0 To S.RStop.GetUpperBound(0)
@@ -719,6 +723,10 @@ REVIEW_AssumptionConcrete:
         G.FillPath(BP, DPATH)
         G.DrawPath(p, DPATH)
 
+
+        BP.Dispose()
+        p.Dispose()
+        DPATH.Dispose()
 
         'draw the horizontal reinforching bars
         For i = 0 To S.RStop.GetUpperBound(0)
