@@ -77,6 +77,9 @@ Partial Module MOD_Concrete
         ' The fill goes first so the outline is painted over it.
         g.FillPath(Fb, grp)
         g.DrawPath(Fr, grp)
+        Fb.Dispose()
+        Fr.Dispose()
+        grp.Dispose()
 
 
         For i = 0 To S.RStop.GetUpperBound(0)
@@ -220,6 +223,9 @@ Partial Module MOD_Concrete
         grp.AddLine(X1, y1, BFWX(0), BFWY(0))
         g.FillPath(Fb, grp)
         g.DrawPath(Fr, grp)
+        Fb.Dispose()
+        Fr.Dispose()
+        grp.Dispose()
 
 
         For i = 0 To S.RStop.GetUpperBound(0)
@@ -278,10 +284,10 @@ Partial Module MOD_Concrete
             'barlenght
             'firstbar
 
-            DrawVerticalReinforcementAtSpace(g, S.Tsection_RBside, Yup, dZ, Xo, Yo, THETA, ROTANG, SCL, -S.Tf / 2 + S.RSbot(0).C, NBar)
+            DrawVerticalReinforcementAtSpace(g, S.Tsection_RBside, Yup, dZ, Xo, Yo, THETA, ROTANG, SCL, -S.Tw / 2 + S.RSbot(0).C, NBar)
             ' The two calls place mirrored columns of side bars at plus and minus the lateral
             ' offset.
-            DrawVerticalReinforcementAtSpace(g, S.Tsection_RBside, Yup, dZ, Xo, Yo, THETA, ROTANG, SCL, S.Tf / 2 - S.RSbot(0).C, NBar)
+            DrawVerticalReinforcementAtSpace(g, S.Tsection_RBside, Yup, dZ, Xo, Yo, THETA, ROTANG, SCL, S.Tw / 2 - S.RSbot(0).C, NBar)
 
 
         End If
@@ -296,7 +302,7 @@ Partial Module MOD_Concrete
         ' Counts of 200 or more, and widths no greater than twice the cover, draw nothing.
         If nBar > 0 And Twidth - 2 * RS.C > 0 And nBar < 200 Then
             Dim dy As Double
-            dy = (Twidth - 2 * RS.C) / (nBar - 1)
+            If nBar > 1 Then dy = (Twidth - 2 * RS.C) / (nBar - 1)
             Dim YR As Double
             YR = -(0.5 * Twidth - RS.C) + Yinit
 
@@ -308,8 +314,8 @@ Partial Module MOD_Concrete
             For i = 1 To nBar
                 BarY = Yo + YR * SCL + (i - 1) * dy * SCL
 
-                Xr = 0.5 * Twidth - RS.C
-                YY = YR
+                Xr = xDraw
+                YY = YR + (i - 1) * dy
 
                 If THETA <> 0 Then
                     Rotate_Coordinates(Xr, YY, 0, 0, THETArad)
@@ -332,7 +338,7 @@ Partial Module MOD_Concrete
     Public Sub DrawHorizontalReinforcementLayer(ByRef g As Graphics, ByRef RS As ReinforcementLayer, ByRef xDraw As Double, ByRef Twidth As Double, ByRef Xo As Integer, ByRef Yo As Integer, ByRef THETA As Double, ByRef THETArad As Double, ByRef SCL As Double, ByRef Yinit As Double, ByRef nBar As Integer)
         If nBar > 0 And Twidth - 2 * RS.c > 0 And nBar < 200 Then
             Dim dy As Double
-            dy = (Twidth - 2 * RS.c) / (nBar - 1)
+            If nBar > 1 Then dy = (Twidth - 2 * RS.c) / (nBar - 1)
             Dim YR As Double
             YR = -(0.5 * Twidth - RS.c) + Yinit
 
@@ -343,8 +349,8 @@ Partial Module MOD_Concrete
             For i = 1 To nBar
                 BarY = Yo + YR * SCL + (i - 1) * dy * SCL
 
-                Xr = 0.5 * Twidth - RS.c
-                YY = YR
+                Xr = xDraw
+                YY = YR + (i - 1) * dy
 
                 If THETA <> 0 Then
                     Rotate_Coordinates(Xr, YY, 0, 0, THETArad)
@@ -369,7 +375,7 @@ Partial Module MOD_Concrete
         If nBar > 0 And Math.Abs(Twidth) > 0 And nBar < 200 Then
             'lenght
             Dim dy As Double
-            dy = Twidth / (nBar - 1)
+            If nBar > 1 Then dy = Twidth / (nBar - 1)
             Dim YR As Double
             YR = Yinit
 
@@ -382,7 +388,7 @@ Partial Module MOD_Concrete
             For i = 1 To nBar
 
                 BarY = YR
-                YY = YR * SCL
+                YY = YR
                 Xr = xDraw + dy * (i - 1)
                 BarX = Xo + Xr * SCL
                 BarY = Yo + YR * SCL
@@ -484,6 +490,9 @@ Partial Module MOD_Concrete
         grp.AddLine(X1, y1, BFWX(0), BFWY(0))
         g.FillPath(Fb, grp)
         g.DrawPath(Fr, grp)
+        Fb.Dispose()
+        Fr.Dispose()
+        grp.Dispose()
 
 
         '' stopbar
@@ -505,7 +514,7 @@ Partial Module MOD_Concrete
             '1st row
             DrawHorizontalReinforcementLayer(g, S.Tsection_InnerFlange, 0.5 * S.H - S.Tf + S.RSbot(0).C, (S.Bf - S.Tw) / 2 - S.RSbot(0).C, Xo, Yo, THETA, ROTANG, SCL, S.Bf / 2 - S.Tw / 2 - S.RSbot(0).C, S.Tsection_InnerFlange.nBars / 2)
 
-            DrawHorizontalReinforcementLayer(g, S.Tsection_InnerFlange, 0.5 * S.H - S.Tf + S.RStop(0).C, (S.Bf - S.Tw) / 2 - S.RSbot(0).C, Xo, Yo, THETA, ROTANG, SCL, -S.Bf / 2 + S.Tw / 2 + S.RSbot(0).C, S.Tsection_InnerFlange.nBars / 2)
+            DrawHorizontalReinforcementLayer(g, S.Tsection_InnerFlange, 0.5 * S.H - S.Tf + S.RSbot(0).C, (S.Bf - S.Tw) / 2 - S.RSbot(0).C, Xo, Yo, THETA, ROTANG, SCL, -S.Bf / 2 + S.Tw / 2 + S.RSbot(0).C, S.Tsection_InnerFlange.nBars / 2)
 
         End If
 
@@ -523,7 +532,7 @@ Partial Module MOD_Concrete
             Dim Yup As Double
             dZ = S.H - S.Tf
             i = S.RSbot.GetUpperBound(0)
-            Yup = 0.5 * S.H - S.RSbot(i).C
+            Yup = -0.5 * S.H + S.RStop(S.RStop.GetUpperBound(0)).C
             If i = 0 Then
                 If S.Tsection_UseWeb2ndLayer Then
                     Yup = -0.5 * S.H + S.RStop(0).C + S.Rv.D + S.RStop(0).R.D + S.Tsection_Web2ndLayer.R.D
@@ -538,8 +547,8 @@ Partial Module MOD_Concrete
             'barlenght
             'firstbar
 
-            DrawVerticalReinforcementAtSpace(g, S.Tsection_RBside, Yup, dZ, Xo, Yo, THETA, ROTANG, SCL, -S.Tf / 2 + S.RStop(0).C, NBar)
-            DrawVerticalReinforcementAtSpace(g, S.Tsection_RBside, Yup, dZ, Xo, Yo, THETA, ROTANG, SCL, S.Tf / 2 - S.RStop(0).C, NBar)
+            DrawVerticalReinforcementAtSpace(g, S.Tsection_RBside, Yup, dZ, Xo, Yo, THETA, ROTANG, SCL, -S.Tw / 2 + S.RStop(0).C, NBar)
+            DrawVerticalReinforcementAtSpace(g, S.Tsection_RBside, Yup, dZ, Xo, Yo, THETA, ROTANG, SCL, S.Tw / 2 - S.RStop(0).C, NBar)
 
 
         End If
@@ -664,6 +673,7 @@ Partial Module MOD_Concrete
         DR = DDR
         Dim Fb As New SolidBrush(Fcolor)
         If DR >= 1 Then g.FillEllipse(Fb, Xo - DR, Yo - DR, 2 * DR, 2 * DR)
+        Fb.Dispose()
     End Sub
 
 
