@@ -766,6 +766,9 @@ Partial Public Module MOD_Concrete
                 End Select
 
             Next
+
+            ' IsMesh is not stored, so it is inferred from the wire naming, as in RebarFromString.
+            R.IsMesh = R.Name.StartsWith("W")
         End With
 
     End Sub
@@ -782,7 +785,13 @@ Partial Public Module MOD_Concrete
     End Function
 
     Public Function I_Tbeam(B As Double, Bw As Double, Tf As Double, D As Double) As Double
-        Return 1.0# / 12.0# * B * D ^ 3
+        ' Flange and web parts about the centroid of the whole section, measured from the top.
+        Dim Af As Double = B * Tf
+        Dim Aw As Double = (D - Tf) * Bw
+        Dim yf As Double = Tf / 2.0#
+        Dim yw As Double = Tf + (D - Tf) / 2.0#
+        Dim yc As Double = (Af * yf + Aw * yw) / A_Tbeam(B, Bw, Tf, D)
+        Return I_rect(B, Tf) + Af * (yc - yf) ^ 2 + I_rect(Bw, D - Tf) + Aw * (yw - yc) ^ 2
     End Function
 
 End Module
