@@ -164,7 +164,7 @@ Module MOD_ConcreteCalcsDeepEX
                 ' by one row when headers are included.
                 col = CheckN + RowOffset
                 S(0, col) = DS.Staging(0).S(CheckN).Name
-                If Not DS.BaseWallIsActive(0, col) Then
+                If Not DS.BaseWallIsActive(0, CheckN) Then
                     col = CheckN + RowOffset
                     S(1, col) = ("N/A")
                     S(2, col) = ("N/A")
@@ -234,6 +234,7 @@ Module MOD_ConcreteCalcsDeepEX
                             MaxW = -1
                             MaxFIS = -1
                             GoodOverall = True.ToString
+                            MaxTOP = S(6, col)
                             ' Continue For skips the rest of this stage only. Rows for later
                             ' stages are still filled.
                             If DS.WallElements.Count = 0 Then
@@ -428,6 +429,7 @@ Module MOD_ConcreteCalcsDeepEX
                         ' stage is checked against the wall assigned to that stage.
                         MyWsec = W.WallProperty(dummy)
                         MinSv = WSEC(MyWsec).Diaphragm(0).Rv.D * 4
+                        CheckB = True
                         If WSEC(MyWsec).WallType = WallTypeConstants._DoubleFixed Or WSEC(MyWsec).WallType = WallTypeConstants._RCfootings Then
                             CheckB = False
                         End If
