@@ -117,9 +117,9 @@ Partial Module MOD_ConcreteDetailSection
 
                 NAX = LocateNeutralAxisGFRP(eScmax, eScn, SNmax, SeNA, RC.ec2, RC.ec3, RC.eru, ResultPos, MyAxial, myMoment, myNA_exists, CD, IsSpiral, myPHI, CS, Concrete(ConcMatIndex), RM, PHI_MAT, MyI)
                 If myMoment < 0 Then
-                    enveMax += 1
                     ' After ten steps, a point equal to the last stored one ends the sweep.
-                    If K > 10 And myMoment = Menv(enveMax - 1) And Nenv(enveMax - 1) = -MyAxial Then GoTo Exit3
+                    If K > 10 And myMoment = Menv(enveMax) And Nenv(enveMax) = -MyAxial Then GoTo Exit3
+                    enveMax += 1
                     ReDim Preserve Menv(enveMax), Nenv(enveMax), eC(enveMax), eT(enveMax), sNA(enveMax), NAexists(enveMax), PHI(enveMax)
 
                     Menv(enveMax) = myMoment
@@ -486,12 +486,11 @@ EndNowGFRP:
             ResultAxial = ResultAxial * phiFactor
             ResultMoment = ResultMoment * phiFactor
 
-            ' Called for every code, not only ACI, so the factored compression of every point is
-            ' capped at the ACI limit. Compression is negative here, hence the Max against
-            ' -Alimit.
+            ' For ACI only, the factored compression of every point is capped at the ACI limit.
+            ' Compression is negative here, hence the Max against -Alimit.
             Dim AlimitC As Double = ACI_ReturnMaxCompressionGFRP(RC.Fc, IsSpiral, CS, MyI)
             Dim Alimit As Double = AlimitC
-            ResultAxial = Math.Max(ResultAxial, -Alimit)
+            If CC.IsACI Then ResultAxial = Math.Max(ResultAxial, -Alimit)
             SetBackColorsToSlices()
             SetBackColorsToRebars()
             Return sGuess
