@@ -156,7 +156,7 @@ Partial Module MOD_ConcreteDetailSection
 
         ''' <summary>
         ''' The eT &gt;= eFD test runs first, so eT at or past eFD always gives 0.55. Between
-        ''' 0.8*eFD and eFD the factor is 1.55 - eT/eFD, so eT = 0.9*eFD gives 0.65.
+        ''' 0.8*eFD and eFD the factor is 1.3 - 0.75*eT/eFD, so eT = 0.9*eFD gives 0.625.
         ''' </summary>
         Public Function ReturnPHI_GFRP(ByRef eT As Double, ByRef eFD As Double, ByRef C As ConcreteCode) As Double
 
@@ -166,7 +166,7 @@ Partial Module MOD_ConcreteDetailSection
             ElseIf eT <= 0.8 * eFD Then
                 PHI = 0.7
             Else
-                PHI = 1.55 - eT / eFD
+                PHI = 1.3 - 0.75 * eT / eFD
             End If
             Return PHI
 
