@@ -37,7 +37,7 @@ Partial Module MOD_ConcreteDetailSection
                 For i = 0 To S.RSleft.GetUpperBound(0)
                     n = S.RSleft(i).N
                     If n > 1 Then
-                        DYINT = (DYTOP - DYBOT) * 2 / (n + 1)
+                        DYINT = (DYTOP - DYBOT) / (n + 1)
                         Add_ReinforcementLine(-X, -X, DYTOP - DYINT, DYBOT + DYINT, S.RSleft(i).R, n, "Left", MyRB, 0)
                     ElseIf n = 1 Then
                         Dim x1 As Double
@@ -53,7 +53,7 @@ Partial Module MOD_ConcreteDetailSection
                 For i = 0 To S.RSright.GetUpperBound(0)
                     n = S.RSright(i).N
                     If n > 1 Then
-                        dyleft = (DYTOP - DYBOT) * 2 / (n + 1)
+                        dyleft = (DYTOP - DYBOT) / (n + 1)
                         Add_ReinforcementLine(X, X, DYTOP - dyleft, DYBOT + dyleft, S.RSright(i).R, n, "Right", MyRB, 0)
                     ElseIf n = 1 Then
                         dyleft = (DYTOP + DYBOT) * 0.5
@@ -542,11 +542,11 @@ Partial Module MOD_ConcreteDetailSection
 
 
                 For ii = 0 To Me.MyRB.GetUpperBound(0)
-                    If Me.MyRB(ii).Y > dxleft Then
+                    If Me.MyRB(ii).X > dxleft Then
                         RBtop = Me.MyRB(ii)
                         dxleft = Me.MyRB(ii).X
                     End If
-                    If Me.MyRB(ii).Y < dxright Then
+                    If Me.MyRB(ii).X < dxright Then
                         RbBot = Me.MyRB(ii)
                         dxright = Me.MyRB(ii).X
                     End If
