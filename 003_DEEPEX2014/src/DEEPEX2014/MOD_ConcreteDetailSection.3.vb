@@ -94,8 +94,10 @@ Partial Module MOD_ConcreteDetailSection
                 YL = (Ymin)
 
                 'first get extreme beam size
-                Dim BsXL2 As Double
-                Dim BsXR2 As Double
+                XboxL = 1000000
+                XboxR = -1000000
+                Dim BsXL2 As Double = XboxL
+                Dim BsXR2 As Double = XboxR
 
 
                 For I = 0 To MyRB.GetUpperBound(0)
@@ -128,8 +130,8 @@ Partial Module MOD_ConcreteDetailSection
                     End If
                 Next
 
-                ' With no interior bar in either row, no inner stirrup is added.
-                If NXL = 0 And NXR = 0 Then Exit Sub
+                ' With at most one interior bar in each row, no inner stirrup is added.
+                If NXL <= 1 And NXR <= 1 Then Exit Sub
                 dxLR = XboxR - XboxL
                 dxHR = BsXR2 - BsXL2
 
@@ -142,10 +144,15 @@ Partial Module MOD_ConcreteDetailSection
                     ' the legs are at 40 and 60.
                     S2 = XboxL + dxLR * Math.Max(NXR / 2, 1)
                     S1 = XboxR - dxLR * Math.Max(NXR / 2, 1)
+                    If Not IsEven(NXR) Then
+                        S2 = S2 - dxLR / 2
+                        S1 = S1 + dxLR / 2
+                    End If
                     BoxW = True
                 End If
                 If NXL > 1 Then
                     If Not BoxW Then
+                        dxHR = dxHR / (NXL + 1)
                         S2 = (BsXL2 + dxHR * Math.Max(NXL / 2, 1))
                         S1 = (BsXR2 - dxHR * Math.Max(NXL / 2, 1))
                     Else
@@ -265,6 +272,7 @@ Partial Module MOD_ConcreteDetailSection
                 End If
                 If NXL > 1 Then
                     If Not BoxW Then
+                        dxHR = dxHR / (NXL + 1)
                         S2 = (YH) - dxHR * Math.Max(NXL / 2, 1)
                         S1 = YL + dxHR * Math.Max(NXL / 2, 1)
                         If Not IsEven(NXL) Then
@@ -545,7 +553,7 @@ Partial Module MOD_ConcreteDetailSection
                 GRP = New GraphicsPath
                 DrawPositionedSteelBeamsRotated(g, MyC1.SteelBMS, False, Xc, Yc, SCL, SCLR, AngRADref, MyI, GRP)
             End If
-            DrawPositionedRebarsRotated(g, MyRBprestress, False, Xc, Yc, SCL, SCLR, (Math.PI / 2 - AngRADref), Color.DarkViolet, MyI)
+            DrawPositionedRebarsRotated(g, MyRBprestress, False, Xc, Yc, SCL, SCLR, AngRADref, Color.DarkViolet, MyI)
 
         End Sub
 
@@ -565,7 +573,7 @@ Partial Module MOD_ConcreteDetailSection
             DrawPositionedSteelBeamsRotated(g, MyC1.SteelBMS, False, X1, Y1, SCLP, SCLR, AngRADref, MyI, Nothing)
 
 
-            DrawPositionedRebarsRotated(g, MyRBprestress, False, X1, Y1, SCLP, SCLR, (Math.PI / 2 - AngRADref), Color.DarkViolet, MyI)
+            DrawPositionedRebarsRotated(g, MyRBprestress, False, X1, Y1, SCLP, SCLR, AngRADref, Color.DarkViolet, MyI)
 
             ' Unlike DrawRotatedPlanFull, this method also draws the stirrups.
             For Each Rv In MyRV
