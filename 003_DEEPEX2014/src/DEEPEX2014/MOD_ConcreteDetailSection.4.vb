@@ -91,6 +91,8 @@ Partial Module MOD_ConcreteDetailSection
             Dim pen As New Pen(Fcolor)
             g.DrawLine(pen, CSng(Fx), CSng(Fy - 2 * ER), CSng(Fx), CSng(Fy + 2 * ER))
             g.DrawLine(pen, CSng(Fx - 2 * ER), CSng(Fy), CSng(Fx + 2 * ER), CSng(Fy))
+            pen.Dispose()
+            brush.Dispose()
         End Sub
         Public Sub DrawPlasticPointAndAxis(ByRef g As System.Drawing.Graphics, ByRef Fcolor As System.Drawing.Color, ByRef Xo As Integer, ByRef Yo As Integer, ByRef SCL As Double, ByRef MyG As ProjectInformation)
             Dim ER As Double = 10
@@ -106,6 +108,8 @@ Partial Module MOD_ConcreteDetailSection
             Dim pen As New Pen(Fcolor)
             g.DrawLine(pen, CSng(Fx), CSng(Fy - 2 * ER), CSng(Fx), CSng(Fy + 2 * ER))
             g.DrawLine(pen, CSng(Fx - 2 * ER), CSng(Fy), CSng(Fx + 2 * ER), CSng(Fy))
+            pen.Dispose()
+            brush.Dispose()
         End Sub
         Public Sub DrawDimensions(ByRef g As System.Drawing.Graphics, ByRef Xo As Integer, ByRef Yo As Integer, ByRef SCL As Double, ByRef MyG As ProjectInformation)
             Dim ERint As Integer = 8
@@ -169,6 +173,7 @@ Partial Module MOD_ConcreteDetailSection
                     S = "H= " & Math.Round(Math.Abs(MyPoly.polygons(1).vertex(1).y - MyPoly.polygons(1).vertex(6).y) * ConvD, 3) & " " & n5
                     DrawDimension(g, MinNPE, MyPoly.polygons(1).vertex(1), ERint, -ERint, S, Color.Black, MyF, Xo, Yo, SCL, MyG)
             End Select
+            MyF.Dispose()
 
         End Sub
         Public Sub SetBackColorsToSlices()
@@ -248,6 +253,7 @@ Partial Module MOD_ConcreteDetailSection
             ' small.
             P.Width = Math.Max(1, R.RB.D * SCLR)
             g.DrawPath(P, R.GRP)
+            P.Dispose()
         End Sub
         Public Sub DrawShearRebarAtRefPoint(ByRef g As System.Drawing.Graphics, ByRef R As RebarShear, ByRef OptShowStress As Boolean, ByRef X1A As Integer, ByRef Y1A As Integer, ByRef SCL As Double, ByRef SCLR As Double, ByRef THETArad As Double)
             If R.GRP Is Nothing Then R.GRP = New System.Drawing.Drawing2D.GraphicsPath
@@ -294,6 +300,7 @@ Partial Module MOD_ConcreteDetailSection
             Dim P As New System.Drawing.Pen(Color.DarkGray)
             P.Width = Math.Max(1, R.RB.D * SCLR)
             g.DrawPath(P, R.GRP)
+            P.Dispose()
         End Sub
 
         Public Sub DrawMomentAxis(ByRef g As System.Drawing.Graphics, ByRef SCL As Double, ByRef Xo As Integer, ByRef Yo As Integer, ByRef MyG As ProjectInformation)
@@ -307,6 +314,7 @@ Partial Module MOD_ConcreteDetailSection
             PEN.DashStyle = Drawing.Drawing2D.DashStyle.Solid
             ' The M+ arrow is drawn perpendicular to the dashed axis.
             DrawLeaderFrom(g, Fx, Fy, 40, THA - Math.PI / 2, 20, 0, "M+", PEN, MyFontMedium, 0)
+            PEN.Dispose()
             ' At zero inclination, no angle arc or horizontal reference line is drawn.
             If THA = 0 Then Exit Sub
             ' Angles above pi are reduced by pi, since an axis at THA and one at THA - pi are the
@@ -327,14 +335,17 @@ Partial Module MOD_ConcreteDetailSection
             Dim Thd As Double = (Th * 180) / Math.PI
 
             g.FillEllipse(brush2, CSng(Fx - ER), CSng(Fy - ER), CSng(2 * ER), CSng(2 * ER))
-            g.FillPie(brush, CSng(Fx - ER), CSng(Fy - ER), CSng(2 * ER), CSng(2 * ER), CSng(0 + Thd), CSng(90 + Thd))
-            g.FillPie(brush, CSng(Fx - ER), CSng(Fy - ER), CSng(2 * ER), CSng(2 * ER), CSng(180 + Thd), CSng(90 + Thd))
+            g.FillPie(brush, CSng(Fx - ER), CSng(Fy - ER), CSng(2 * ER), CSng(2 * ER), CSng(0 + Thd), 90)
+            g.FillPie(brush, CSng(Fx - ER), CSng(Fy - ER), CSng(2 * ER), CSng(2 * ER), CSng(180 + Thd), 90)
             Dim penNA As New Pen(Fcolor)
             ' The axis is drawn 150 px either side of the point along Incline. The y term uses
             ' minus sin because screen y grows downward.
             g.DrawLine(penNA, CSng(Fx + 150 * Math.Cos(Th)), CSng(Fy - 150 * Math.Sin(Th)), CSng(Fx - 150 * Math.Cos(Th)), CSng(Fy + 150 * Math.Sin(Th)))
             ' This is a short tick perpendicular to the axis, 3*r1 long on each side.
             g.DrawLine(penNA, CSng(Fx + 3 * r1 * Math.Sin(Th)), CSng(Fy + 3 * r1 * Math.Cos(Th)), CSng(Fx - 3 * r1 * Math.Sin(Th)), CSng(Fy - 3 * r1 * Math.Cos(Th)))
+            penNA.Dispose()
+            brush.Dispose()
+            brush2.Dispose()
 
         End Sub
         Public Sub SetDetectionStates(ByRef x As Integer, ByRef y As Integer)
