@@ -125,9 +125,9 @@ Partial Public Class ConcreteDetailedSection
                 For I As Integer = 0 To MyRBprestress.GetUpperBound(0)
                     If CS.PRS.PrestressMatType = 0 Then
                         MyRBprestress(I).Pe = 0.75 * MyRBprestress(I).Pu_strand
-                    ElseIf CS.PRS.PrestressMatIndex = 1 Then
+                    ElseIf CS.PRS.PrestressMatType = 1 Then
                         MyRBprestress(I).Pe = 0.65 * MyRBprestress(I).Pu_strand
-                    ElseIf CS.PRS.PrestressMatIndex = 2 Then
+                    ElseIf CS.PRS.PrestressMatType = 2 Then
                         MyRBprestress(I).Pe = 0.7 * MyRBprestress(I).Pu_strand
                     End If
                 Next
@@ -480,7 +480,7 @@ Finish:
         ReDim Preserve PHI(K)
 
         Nenv(K) = Pmax
-        If CD.IsACI Then
+        If CD.IsACI AndAlso CS.PRS.PrestressType <> 0 Then
             Nenv(K) = Pmax * LRFD_ReturnPHIprestress(Me.Type, -0.02, -0.02, 0.005)
         End If
 
