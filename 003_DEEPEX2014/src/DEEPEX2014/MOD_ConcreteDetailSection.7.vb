@@ -36,7 +36,7 @@ Partial Module MOD_ConcreteDetailSection
             If RES1 Then
 
                 dist = DistanceBetweenNodes(SNp, SN)
-                POS = NodePositionFromLine(SNt, S, ang)
+                POS = NodePositionFromLine(SN, S, ang)
                 If (dist * POS > R1) Then
                     R1 = dist * POS
                     SNmaxFound = True
@@ -82,7 +82,7 @@ Partial Module MOD_ConcreteDetailSection
         End Sub
 
         Public Function DistanceBetweenNodes(ByRef S1 As sNodeCl, ByRef S2 As sNodeCl) As Double
-            DistanceBetweenNodes = System.Math.Sqrt(System.Math.Pow(S2.x - S1.x, 2) + System.Math.Pow(S2.y - S1.y, 2) + (S2.z - S1.z))
+            DistanceBetweenNodes = System.Math.Sqrt(System.Math.Pow(S2.x - S1.x, 2) + System.Math.Pow(S2.y - S1.y, 2) + System.Math.Pow(S2.z - S1.z, 2))
         End Function
         ''' <summary>
         ''' Returns only -1, 0 or 1, which turns distances into signed ones above. The 0 case needs
