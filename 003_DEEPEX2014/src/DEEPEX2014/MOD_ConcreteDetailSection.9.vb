@@ -406,7 +406,7 @@ Partial Module MOD_ConcreteDetailSection
 
 
             Dim ff As Double = fc
-            If Not MyI.UnitSystem = 1 Then
+            If Not MyI.UnitSystem = 2 Then
                 ff *= UnitConvert(MyI.UnitSystem - 1).fc / UnitConvert(1).fc
             End If
 
@@ -431,7 +431,7 @@ Partial Module MOD_ConcreteDetailSection
 
 
             Dim ff As Double = fc
-            If Not MyI.UnitSystem = 1 Then
+            If Not MyI.UnitSystem = 2 Then
                 ff *= UnitConvert(MyI.UnitSystem - 1).fc / UnitConvert(1).fc
             End If
 
@@ -576,8 +576,8 @@ Partial Module MOD_ConcreteDetailSection
             Dim DistCGPStoNA As Double = ht / 2
             Dim YCentroidNAtoCGPStoDist As Double = yt - DistCGPStoNA
 
-            ' V/S factor, floored at 0. An = 144 and perimeter = 48 give 1.45 - 0.13*3 = 1.06.
-            Dim kh As Double = Math.Max(1.45 - 0.13 * An / perimeter, 0)
+            ' V/S factor, floored at 1.0. An = 144 and perimeter = 48 give 1.45 - 0.13*3 = 1.06.
+            Dim kh As Double = Math.Max(1.45 - 0.13 * An / perimeter, 1.0)
             Dim kHc As Double = 1.56 - 0.008 * H
             Dim kfc As Double = 5 / (1 + fci)
             Dim KHa As Double = 2 - 0.014 * H
@@ -591,7 +591,7 @@ Partial Module MOD_ConcreteDetailSection
             Dim Dfcnt_i As Double = 1.9 * kh * kHc * kfc * kti3 * (ti ^ (-0.118))
             Dim dfcnt_f As Double = 1.9 * kh * kHc * kfc * kti2 * (td ^ (-0.118))
 
-            Dim dfapit_dt_f As Double = kh * KHa * kti3 * 0.00048
+            Dim dfapit_dt_f As Double = kh * KHa * kfc * kti3 * 0.00048
             ' Epsi / Eci here is the strand-to-concrete modular ratio. The bracket grows with
             ' eccentricity squared over Ig, so Ig must be nonzero.
             Dim Ksp As Double = 1 / (1 + (Epsi / Eci) * Apstotal / An * (1 + An * ((YCentroidNAtoCGPStoDist) ^ 2) / Ig) * (1 + 0.7 * Dfcnt_i))
@@ -599,7 +599,7 @@ Partial Module MOD_ConcreteDetailSection
 
             Dim dfpcdt_f As Double = (Epsi / Eci) * SIGMA_cgps * Dfcnt_i * Ksp
 
-            Dim fy As Object = 270
+            Dim fy As Object = fpu
             Dim fpy As Object = 0.9 * fy
             Dim fpdf As Object = Math.Max(fpi - EpsilonCGPS, 0.55 * fpy)
             ' Log10 of 24*(td - ti) needs td > ti. Equal times give negative infinity and reversed
@@ -715,7 +715,7 @@ Partial Module MOD_ConcreteDetailSection
             ' Strain is taken as linear through the depth: a point at distance T carries ecpr_Top
             ' weighted by (1 - T/H) and ecpr_Bot weighted by T/H. CompMat, TensMat, CompMom and
             ' TensMom are those weighted stiffness sums, so CompMat and CompMom must be nonzero.
-            ecpr_Bot = -PrestressForce / (TensMat - CompMat * (PrestressMom + TensMom) / CompMom)
+            ecpr_Bot = (-PrestressForce + CompMat * PrestressMom / CompMom) / (TensMat - CompMat * TensMom / CompMom)
             ' Given ecpr_Bot, ecpr_Top follows from axial balance: CompMat*eTop + TensMat*eBot =
             ' -PrestressForce.
             ecpr_Top = (-PrestressForce - TensMat * ecpr_Bot) / CompMat
