@@ -387,10 +387,11 @@ L0:
                     If Not S.RStop Is Nothing Then
                         Dim No As Integer = S.RStop(0).N
                         ' A single layer uses only the first top bar set, on the centre line, and
-                        ' only when it has at least one bar.
+                        ' only when it has at least one bar. The bars are spaced evenly over the
+                        ' width, the end ones half a spacing in from the sides.
                         If No >= 1 Then
 
-                            Add_ReinforcementLine(-DX, DX, 0, 0, S.RStop(0).R, No, "Top", MyRB, 0)
+                            Add_ReinforcementLine(-B + B / No, B - B / No, 0, 0, S.RStop(0).R, No, "Top", MyRB, 0)
                         End If
                     End If
                 End If
@@ -448,9 +449,9 @@ L0:
 
                     MyRV.Add(RV)
                 Case 1
-                    ' In this layout the x half-size adds a full tie diameter while the y
-                    ' half-size adds half of one.
-                    Dim DX As Double = S.PRS.PrestressBar_D / 2 + S.Rv.D
+                    ' In this layout both the x and the y half-size add half a tie
+                    ' diameter.
+                    Dim DX As Double = S.PRS.PrestressBar_D / 2 + S.Rv.D / 2
                     DIAM = DIAM / 2 + S.Rv.D / 2
                     Dim S1 As New sNodeCl With {.x = DX, .y = DIAM}, S2 As New sNodeCl With {.x = -DX, .y = -DIAM}
                     Dim RV As New RebarShear
