@@ -1053,7 +1053,7 @@ Public Module MOD_ConcreteElements
             Dim U As Rebar
             U = New Rebar
             ' Type 0 sections under codes 0 and 2 follow Column_Reinf_Type, while code 1 always
-            ' uses distributed bars. Type 4 only recounts bars. Any other type finds no solution
+            ' uses distributed bars. Type 4 recounts bars and may change the bar. Any other type finds no solution
             ' and leaves MyR unassigned.
             Select Case SC.Type
                 Case Is = 0
@@ -1080,8 +1080,8 @@ Public Module MOD_ConcreteElements
                             U = ReturnRequiredBars_RectDistributed(Ast, SC, RB, Standrd, MinBarDiam, foundSol, SPmin, nRtop, nRside, RCS, MyI)
                     End Select
                 Case Is = 4
-                    nRtop = ReturnRequiredBars_NumberCircular(Ast, SC.RSbot(0).R, RB, Standrd, MinBarDiam, foundSol)
                     U = SC.RStop(0).R
+                    nRtop = ReturnRequiredBars_NumberCircular(Ast, U, RB, Standrd, MinBarDiam, foundSol)
             End Select
             SolutionFound = foundSol
             If foundSol = True Then
@@ -1370,6 +1370,8 @@ L99:
             Dim SCL As Double = DetailSec(indx).SetDrawScale(0, 0, 200, 200, MyI)
             C.GraphControl.GraphPane.GraphObjList.Clear()
             Call DetailSec(indx).Draw(g, False, False, SCL, 0, 0, MyI, myPath, 0, True, True)
+            g.Dispose()
+            myPath.Dispose()
             Dim img As New ZedGraph.ImageObj(bmp, PP, ZedGraph.CoordType.PaneFraction, ZedGraph.AlignH.Right, ZedGraph.AlignV.Top)
             img.IsScaled = False
             C.GraphControl.GraphPane.GraphObjList.Add(img)
@@ -1410,7 +1412,7 @@ L99:
                     myID = 64
                     MyS = lstr(myID)
                     If Ptype = ELEMENT_COLUMN Then
-                        myID = 65
+                        myID = 66
                         MyS = lstr(myID)
                     End If
             End Select
@@ -1615,7 +1617,7 @@ L99:
                 AvSpac(2) = L / 6
                 AvSpac(1) = L - AvSpac(0) - AvSpac(2)
                 For i = 0 To n
-                    idxBarSTR(i) = System.Math.Round(AvSpac(i) * 1000, 0)
+                    idxBarSTR(i) = System.Math.Round(AvSpac(i) * MyG.ConvLD, 0)
                     LSEC(i + 1) = CInt(LSEC(i) + AvSpac(i) * SCL)
                 Next
                 LSEC(n + 1) = CInt(LSEC(0) + L * SCL)
@@ -1623,7 +1625,7 @@ L99:
                 ' Any other count splits L equally, measured from the beam start.
                 For i = 0 To n
                     AvSpac(i) = L * (i + 1) / (n + 1)
-                    idxBarSTR(i) = L / (n + 1) * 1000
+                    idxBarSTR(i) = L / (n + 1) * MyG.ConvLD
                     LSEC(i + 1) = CInt(LSEC(0) + AvSpac(i) * SCL)
                 Next
             End If
@@ -1756,7 +1758,12 @@ L99:
                     g.DrawString(str, Myf, Drawing.Brushes.Black, x, y0)
 
                 Next
+                MyPEN.Dispose()
             End If
+            myP.Dispose()
+            vStrips.Dispose()
+            PenBar.Dispose()
+            Myf.Dispose()
         End Sub
         ''' <summary>
         ''' Column side view: length runs down the screen, with position L at NewX1 at the top and
@@ -2094,10 +2101,12 @@ L99:
             Dim k As Integer
             If DetailSec(indx).MyRB(iBar).IsExaminedForLong = True Then Exit Sub
             DetailSec(indx).MyRB(iBar).IsExaminedForLong = True
-            Dim nL As Integer = L.GetUpperBound(0)
+            Dim nL As Integer = -1
+            If L IsNot Nothing Then nL = L.GetUpperBound(0)
             If DetailSec(indx).MyRB(iBar).ConnectLeftBar < 0 Then
                 'create a New Longitudinal bar
                 Call AddLongBarToArray(L)
+                nL = L.GetUpperBound(0)
                 L(nL).RB = DetailSec(indx).MyRB(iBar).RB
                 L(nL).X = DetailSec(indx).MyRB(iBar).X
                 L(nL).Y = DetailSec(indx).MyRB(iBar).Y
