@@ -63,7 +63,7 @@ Partial Module MOD_ConcreteSections
                     Case "ReinforcementIsDefined" : ReinforcementIsDefined = CBool(T.InnerText)
                     Case "UseMultipleLayers" : UseMultipleLayers = CBool(T.InnerText)
                     Case "nLtop" : nLtop = CInt(T.InnerText)
-                    Case "nLbot" : nLtop = CInt(T.InnerText)
+                    Case "nLbot" : nLbot = CInt(T.InnerText)
 
                     ' Older files give clearances as loose elements rather than inside a
                     ' reinforcement set, so the first set is created when absent to hold the
