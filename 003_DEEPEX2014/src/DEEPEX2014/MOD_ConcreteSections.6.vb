@@ -282,6 +282,7 @@ Partial Module MOD_ConcreteSections
             End If
             If Not RSright Is Nothing Then iR = RSright.GetUpperBound(0) Else iR = -1
             If iR >= 0 Then
+                ReDim S2.RSright(iR)
                 For i = 0 To iR
                     If Not RSright(i) Is Nothing Then
                         S2.RSright(i) = RSright(i).clone
@@ -616,7 +617,7 @@ Partial Module MOD_ConcreteSections
                     ' This is the bar circle diameter, the section depth less cover on both sides;
                     ' for example H = 600 and cover 50 give 500. The circle is centred on the
                     ' origin.
-                    dxL = H - 2 * RStop(0).C
+                    dxL = H - 2 * c
                     ' The bar count of the first top set is converted to Integer here, so a
                     ' fractional count is rounded.
                     Call AddCircularUserBars(dxL, p2, RStop(0).R, CInt(RStop(0).N))
