@@ -157,8 +157,9 @@ Partial Public Module MOD_ConcreteSections
                 CS(i).RSbot(0).N = 2
 
                 ' This picks steel entry 2, or the last entry if there are fewer than three. Fy
-                ' above was read from entry 0 and is not re-read here.
+                ' is re-read from the chosen entry.
                 CS(i).RebarMatIndex = Math.Min(2, RebarSteel.GetUpperBound(0))
+                CS(i).Fy = RebarSteel(CS(i).RebarMatIndex).Ft(0)
             Next i
 
         End Sub
