@@ -64,7 +64,7 @@ Partial Module MOD_ConcreteSections
                 For i As Integer = 0 To FX.GetUpperBound(0)
                     Myult = MyultRef
                     MyULTZERO = MyULTZERORef
-                    PultDown = PultUPRef
+                    PultDown = PultDownRef
                     PultUP = PultUPRef
                     PultMyuMxu = PultDown
                     MyuMxu = MyULTZERO
@@ -219,9 +219,10 @@ Partial Module MOD_ConcreteSections
                 Case 7 'Tube
                     Return_Area = (PI / 4.0#) * (H ^ 2 - Dinside ^ 2)
                 Case 8 'Octagonal
-                    ' Equals 4·H²·sin(π/8), about 1.531·H², so H = 1.0 gives 1.531. The octagonal
+                    ' Corners on the circle of diameter H (as SetFromOctagon builds it): equals
+                    ' 0.5·√2·H², about 0.707·H², so H = 1.0 gives 0.707. The octagonal
                     ' net concrete area uses the same expression.
-                    Return_Area = 4.0# * 2.0# * (1.0# * H * Cos(PI / 16.0#) * H * Sin(PI / 16.0#))
+                    Return_Area = 0.5# * Sqrt(2.0#) * H ^ 2
                 Case 1, 2, 3, 6 'T Beams
                     ' Flange plus the web below it. H = 1.0, Tf = 0.2, Tw = 0.3, Bf = 1.0 give
                     ' 0.44.
@@ -460,7 +461,7 @@ Partial Module MOD_ConcreteSections
                     ' one.
                     ReturnNetConcreteArea = (PI / 4) * Max((H ^ 2 - Dinside ^ 2), 0)
                 Case 8
-                    ReturnNetConcreteArea = 4.0# * 2.0# * (1.0# * H * Cos(PI / 16.0#) * H * Sin(PI / 16.0#))
+                    ReturnNetConcreteArea = 0.5# * Sqrt(2.0#) * H ^ 2
                 Case 9
                     If SteelSecHasConc Then
                         ReturnNetConcreteArea = SteelSection_ExternalConcreteArea() + SteelSection_InternalConcreteArea()
@@ -517,6 +518,8 @@ Partial Module MOD_ConcreteSections
                 ' 0.346.
                 If H > SteelBMS(0).BM.D Then
                     SteelSection_ExternalConcreteArea -= (PI * 0.25) * SteelBMS(0).BM.D ^ 2
+                Else
+                    SteelSection_ExternalConcreteArea = 0.0#
                 End If
             Else
                 ' For non-pipe steel the steel area is taken out of the full circle, floored at 0.
