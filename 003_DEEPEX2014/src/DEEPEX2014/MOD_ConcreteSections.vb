@@ -198,9 +198,13 @@ Partial Public Module MOD_ConcreteSections
                     ' Each side is reset to a single layer, since only layer 0 is saved. This must
                     ' run before Rtop, RBot, RLeft and RRight, which fill that layer.
                     ReDim SC(iC).RStop(0)
+                    SC(iC).RStop(0) = New ReinforcementSet()
                     ReDim SC(iC).RSbot(0)
+                    SC(iC).RSbot(0) = New ReinforcementSet()
                     ReDim SC(iC).RSleft(0)
+                    SC(iC).RSleft(0) = New ReinforcementSet()
                     ReDim SC(iC).RSright(0)
+                    SC(iC).RSright(0) = New ReinforcementSet()
                     Dim N As Integer
                     For i As Integer = 0 To X.ChildNodes.Count - 1
                         Select Case X.ChildNodes(i).LocalName
@@ -258,19 +262,19 @@ Partial Public Module MOD_ConcreteSections
         x.WriteStartElement("Rtop")
         x.WriteAttributeString("id", "All")
 
-        WriteRebarToXML(x, "0", SC.RStop(0).R, "Rebar_steel")
+        If SC.RStop IsNot Nothing Then WriteRebarToXML(x, "0", SC.RStop(0).R, "Rebar_steel")
         x.WriteEndElement()
         x.WriteStartElement("RBot")
         x.WriteAttributeString("id", "All")
-        WriteRebarToXML(x, "1", SC.RSbot(0).R, "Rebar_steel")
+        If SC.RSbot IsNot Nothing Then WriteRebarToXML(x, "1", SC.RSbot(0).R, "Rebar_steel")
         x.WriteEndElement()
         x.WriteStartElement("RLeft")
         x.WriteAttributeString("id", "All")
-        WriteRebarToXML(x, "1", SC.RSleft(0).R, "Rebar_steel")
+        If SC.RSleft IsNot Nothing Then WriteRebarToXML(x, "1", SC.RSleft(0).R, "Rebar_steel")
         x.WriteEndElement()
         x.WriteStartElement("RRight")
         x.WriteAttributeString("id", "All")
-        WriteRebarToXML(x, "1", SC.RSright(0).R, "Rebar_steel")
+        If SC.RSright IsNot Nothing Then WriteRebarToXML(x, "1", SC.RSright(0).R, "Rebar_steel")
         x.WriteEndElement()
         x.WriteStartElement("Rv")
         x.WriteAttributeString("id", "All")
@@ -303,8 +307,8 @@ Partial Public Module MOD_ConcreteSections
 
         S2.TreatAsSlab = S1.TreatAsSlab
 
-        ' A side array of Nothing makes GetUpperBound throw, and counts not reached before that
-        ' stay 0.
+        ' A side array of Nothing makes GetUpperBound throw; the top and bottom counts then
+        ' become 0, and a side count is -1 when its array is Nothing.
         Try
             n1 = S1.RStop.GetUpperBound(0)
             n2 = S1.RSbot.GetUpperBound(0)
@@ -313,6 +317,8 @@ Partial Public Module MOD_ConcreteSections
         Catch ex As Exception
             n1 = 0
             n2 = 0
+            n3 = If(S1.RSleft Is Nothing, -1, S1.RSleft.GetUpperBound(0))
+            n4 = If(S1.RSright Is Nothing, -1, S1.RSright.GetUpperBound(0))
             Dim xL, X2 As Integer
             xL = 0 : X2 = 0
             ConcElResetReinforcementLayers(S1, xL, X2)
