@@ -25,7 +25,7 @@ Module MOD_ConsolidationCalcs
             CalculateStrainsAndVoidRatios(c, c.eo)
 
             'after values
-            If c.Data Is Nothing Then Exit Sub
+            If c.Data Is Nothing OrElse c.Data.Count = 0 Then Exit Sub
             Dim last As Integer = c.Data.Count - 1
             Dim eFINAL As Double = c.Data(last).e
 
@@ -41,7 +41,7 @@ Module MOD_ConsolidationCalcs
         Shared Sub CalculateStrainsAndVoidRatios(ByRef c As ConsolidationRawData, ByRef eo As Object)
             Dim multiplier As Double = 1.0
             If c.DeflectionUnits = 0 Then
-                multiplier = 1 / 25.4
+                multiplier = 25.4
             End If
             For Each pt In c.Data
                 pt.Strain = pt.Cumulative_Deflection * multiplier / c.Height_mm
@@ -112,8 +112,8 @@ Module MOD_ConsolidationCalcs
 
             wt_wet_grams = wt_wet - wt_dry
 
-            ' Divides by the net wet weight, so the fraction stays below 1.
-            Dim ans As Double = wt_wet_grams / wt_wet
+            ' Divides by the net dry weight, giving water over solids.
+            Dim ans As Double = wt_wet_grams / wt_dry
             ans = Math.Max(ans, 0)
             If ReturnPercent = True Then
                 ans = ans * 100
