@@ -31,7 +31,7 @@ Module MOD_CorrugatedSheetingCalculator
                     Select Case s.Type
                         Case 0 '=2L Back to Back
                             Dim M As Double = s.Sxx * s.FySkin * Rb * MyI.ConvFY * MyI.ConvDX
-                            If c.IsService = False Then
+                            If c.IsService Then
                                 MyXML.Add_ThreeParameterMultiply("M", "cap.des", GREEK_PHI, "c", "F", "y.skin", "S", "xx.elastic", Math.Round(M, MyI.RoundM), " 2L basic moment capacity")
                             Else
                                 M = M * 1 / FS
@@ -45,7 +45,7 @@ Module MOD_CorrugatedSheetingCalculator
                     End Select
                 Case 1 'Test institute method without tensile flange
                     Dim M As Double = s.Sxx * s.FySkin * Rb * MyI.ConvFY * MyI.ConvDX
-                    If c.IsService = False Then
+                    If c.IsService Then
                         MyXML.Add_ThreeParameterMultiply("M", "cap.des", GREEK_PHI, "c", "F", "y.skin", "S", "xx.elastic", Math.Round(M, MyI.RoundM), " based on Sxx calc.")
                     Else
                         M = M * 1 / FS
@@ -188,8 +188,8 @@ Module MOD_CorrugatedSheetingCalculator
                 If IsEQK Then Rv *= 1.5
             End If
 
-            Dim Vcap As Double = s.tSkin * s.h * Rv * s.FySkin * MyI.ConvFY / (s.Sbolt * MyI.ConvDX)
-            Dim Vcap2 As Double = s.MyBolt.FShearBoltLRFD(s.MyBolt.ASTM_Type, Rv, MyI)
+            Dim Vcap As Double = s.tSkin * s.h * Rv * s.FySkin * MyI.ConvFY
+            Dim Vcap2 As Double = s.MyBolt.FShearBoltLRFD(s.MyBolt.ASTM_Type, Rv, MyI) * s.MyBolt.Ast * MyI.ConvFY
             Dim Vcap_bolt As Double = Math.Min(Vcap, Vcap2) / s.Sbolt * MyI.ConvLD
             If c.IsService = False Then Vcap_bolt *= 1 / FS
             CalculateShearCapacity = Vcap_bolt
