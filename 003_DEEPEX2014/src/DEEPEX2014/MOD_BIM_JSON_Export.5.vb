@@ -313,9 +313,9 @@ Partial Module MOD_BIM_JSON_Export
                 dirNormalVector.Z = NN1.Z * scaleFactor - maxDimension * dirNormalVector.Z
 
             End If
-            content.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({dirNormalVector.X},{dirNormalVector.Y},{dirNormalVector.Z}));") : Dim placementPointId = entityId : entityId += 1
-            content.AppendLine($"#{entityId}= IFCDIRECTION(({normalizedDirection.X},{normalizedDirection.Y},{normalizedDirection.Z}));") : Dim xAxisId As Integer = entityId : entityId += 1
-            content.AppendLine($"#{entityId}= IFCDIRECTION(({worldUp.X},{worldUp.Y},{worldUp.Z}));") : Dim zAxisId As Integer = entityId : entityId += 1
+            content.AppendLine(FormattableString.Invariant($"#{entityId}= IFCCARTESIANPOINT(({dirNormalVector.X},{dirNormalVector.Y},{dirNormalVector.Z}));")) : Dim placementPointId = entityId : entityId += 1
+            content.AppendLine(FormattableString.Invariant($"#{entityId}= IFCDIRECTION(({normalizedDirection.X},{normalizedDirection.Y},{normalizedDirection.Z}));")) : Dim xAxisId As Integer = entityId : entityId += 1
+            content.AppendLine(FormattableString.Invariant($"#{entityId}= IFCDIRECTION(({worldUp.X},{worldUp.Y},{worldUp.Z}));")) : Dim zAxisId As Integer = entityId : entityId += 1
 
             Dim concreteBeamPlacement3dId As Integer = entityId
             ' The second argument is the IFC Axis (local Z) and the third is the RefDirection, so
