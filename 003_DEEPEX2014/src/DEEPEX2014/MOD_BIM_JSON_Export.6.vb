@@ -384,9 +384,9 @@ Partial Module MOD_BIM_JSON_Export
                 Dim startPointId As Integer = entityId
                 entityId += 1
 
-                ' Both offsets are taken off the end point. For a strutLength of 10, OffsetStart
-                ' 0.5 and OffsetEnd 0.3, the bar runs from z = 0.5 to z = 9.2.
-                Dim zEnd As Double = strutLength - OffsetEnd - OffsetStart
+                ' Only the end offset is taken off the end point. For a strutLength of 10, OffsetStart
+                ' 0.5 and OffsetEnd 0.3, the bar runs from z = 0.5 to z = 9.7.
+                Dim zEnd As Double = strutLength - OffsetEnd
                 sb.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({x.ToString("F6")},{y.ToString("F6")},{zEnd.ToString("F6")}));")
                 Dim endPointId As Integer = entityId
                 entityId += 1
