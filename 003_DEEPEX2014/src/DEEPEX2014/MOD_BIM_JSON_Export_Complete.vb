@@ -94,7 +94,7 @@ Partial Module MOD_BIM_JSON_Export
                 beamLocalY += steelBeam.D * convDX + 0.05                                                                '' gap (distance)
             End If
 
-            output.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({beamLocalX.ToString("F6")},{beamLocalY.ToString("F6")},{beamLocalZ}));")
+            output.AppendLine($"#{entityId}= IFCCARTESIANPOINT(({beamLocalX.ToString("F6", Globalization.CultureInfo.InvariantCulture)},{beamLocalY.ToString("F6", Globalization.CultureInfo.InvariantCulture)},{beamLocalZ.ToString(Globalization.CultureInfo.InvariantCulture)}));")
             Dim beamLocalPointId = entityId
             entityId += 1
 
@@ -259,12 +259,12 @@ Partial Module MOD_BIM_JSON_Export
             Dim concreteName As String = $"{baseName}_ConcretePanel"
             Dim concreteDescription As String = $"SPTC Tremied Concrete Panel - {actualPanelLength.ToString("F2")}m x {panelThickness.ToString("F2")}m x {actualPanelHeight.ToString("F2")}m"
 
-            output.AppendLine($"#{entityId}= IFCWALL('{concreteGuid}',#4,'{concreteName}','{concreteDescription}',$,#{concretePlacementId},#{concreteShapeId},$,'SPTC_CONCRETE');")
+            output.AppendLine($"#{entityId}= IFCWALL('{concreteGuid}',#4,'{concreteName}','{concreteDescription}',$,#{concretePlacementId},#{concreteShapeId},'SPTC_CONCRETE',.NOTDEFINED.);")
             Dim concreteId = entityId
             entityId += 1
 
             '' Concrete panel properties
-            output.AppendLine(CreateSPTCPanelProperties(concreteId, wallSection, panelLength, panelThickness, actualPanelHeight, entityId))
+            output.AppendLine(CreateSPTCPanelProperties(concreteId, wallSection, actualPanelLength, panelThickness, actualPanelHeight, entityId))
 
             Return concreteId
         End Function
@@ -397,14 +397,14 @@ Partial Module MOD_BIM_JSON_Export
             Dim typeName As String = $"SPTC_Steel_{bm.DES}"
             Dim typeDescription As String = $"SPTC Steel Beam Type - {bm.DES}"
 
-            ' HasPropertySets is left unset, and the properties are attached afterwards by a
-            ' separate relation entity.
-            contentStorage.AppendLine($"#{entityId}= IFCBEAMTYPE('{typeGuid}',#4,'{typeName}','{typeDescription}',$,$,$,$,$,.BEAM.);")
+            ' HasPropertySets names the type's property set, written right after the type.
             Dim beamTypeId = entityId
             entityId += 1
 
-            '' SPTC steel beam properties applied to type
-            contentStorage.AppendLine(CreateSPTCSteelTypeProperties(beamTypeId, bm, wsec, entityId))
+            '' SPTC steel beam properties applied to type (the property set is the last entity written)
+            Dim typeProps As String = CreateSPTCSteelTypeProperties(beamTypeId, bm, wsec, entityId)
+            contentStorage.AppendLine($"#{beamTypeId}= IFCBEAMTYPE('{typeGuid}',#4,'{typeName}','{typeDescription}',$,(#{entityId - 1}),$,$,$,.BEAM.);")
+            contentStorage.AppendLine(typeProps)
 
             Return beamTypeId
         End Function
@@ -428,12 +428,13 @@ Partial Module MOD_BIM_JSON_Export
             Dim typeName As String = $"SPTC_Concrete_{c.Name?.Replace("'", "''")}"
             Dim typeDescription As String = "SPTC Tremied Concrete Panel Type"
 
-            contentStorage.AppendLine($"#{entityId}= IFCWALLTYPE('{typeGuid}',#4,'{typeName}','{typeDescription}',$,$,$,$,$,.STANDARD.);")
             Dim wallTypeId = entityId
             entityId += 1
 
-            '' SPTC panel properties applied to type
-            contentStorage.AppendLine(CreateSPTCConcreteTypeProperties(wallTypeId, c, wsec, hasReinforcement, entityId))
+            '' SPTC panel properties applied to type (the property set is the last entity written)
+            Dim typeProps As String = CreateSPTCConcreteTypeProperties(wallTypeId, c, wsec, hasReinforcement, entityId)
+            contentStorage.AppendLine($"#{wallTypeId}= IFCWALLTYPE('{typeGuid}',#4,'{typeName}','{typeDescription}',$,(#{entityId - 1}),$,$,$,.STANDARD.);")
+            contentStorage.AppendLine(typeProps)
 
             Return wallTypeId
         End Function
@@ -468,9 +469,6 @@ Partial Module MOD_BIM_JSON_Export
             If propertyIds.Count > 0 Then
                 Dim propertySetId = entityId
                 props.AppendLine($"#{entityId}= IFCPROPERTYSET('{GenerateIFCGUID()}',#4,'Pset_SPTCSteelType','SPTC steel component type properties',({String.Join(",", propertyIds.Select(Function(id) $"#{id}"))}));")
-                entityId += 1
-
-                props.AppendLine($"#{entityId}= IFCRELDEFINESBYTYPE('{GenerateIFCGUID()}',#4,'SPTC Steel Type Properties','Defines SPTC steel type properties',(#{typeId}),#{propertySetId});")
                 entityId += 1
             End If
 
@@ -516,9 +514,6 @@ Partial Module MOD_BIM_JSON_Export
             If propertyIds.Count > 0 Then
                 Dim propertySetId = entityId
                 props.AppendLine($"#{entityId}= IFCPROPERTYSET('{GenerateIFCGUID()}',#4,'Pset_SPTCConcreteType','SPTC concrete component type properties',({String.Join(",", propertyIds.Select(Function(id) $"#{id}"))}));")
-                entityId += 1
-
-                props.AppendLine($"#{entityId}= IFCRELDEFINESBYTYPE('{GenerateIFCGUID()}',#4,'SPTC Concrete Type Properties','Defines SPTC concrete type properties',(#{typeId}),#{propertySetId});")
                 entityId += 1
             End If
 
@@ -618,12 +613,12 @@ Partial Module MOD_BIM_JSON_Export
             Dim concreteName As String = $"{baseName}_" & GENERAL_DESCRIBE
             Dim concreteDescription As String = $"{GENERAL_DESCRIBE} - {actualPanelLength.ToString("F2")}m x {panelThickness.ToString("F2")}m x {actualPanelHeight.ToString("F2")}m"
 
-            output.AppendLine($"#{entityId}= IFCWALL('{concreteGuid}',#4,'{concreteName}','{concreteDescription}',$,#{concretePlacementId},#{concreteShapeId},$,'SPTC_CONCRETE');")
+            output.AppendLine($"#{entityId}= IFCWALL('{concreteGuid}',#4,'{concreteName}','{concreteDescription}',$,#{concretePlacementId},#{concreteShapeId},'SPTC_CONCRETE',.NOTDEFINED.);")
             Dim concreteId = entityId
             entityId += 1
 
             '' Panel properties
-            output.AppendLine(CreateGeneralPanelProperties(concreteId, wallSection, panelLength, panelThickness, actualPanelHeight, entityId, GENERAL_DESCRIBE))
+            output.AppendLine(CreateGeneralPanelProperties(concreteId, wallSection, actualPanelLength, panelThickness, actualPanelHeight, entityId, GENERAL_DESCRIBE))
 
             Return concreteId
         End Function
