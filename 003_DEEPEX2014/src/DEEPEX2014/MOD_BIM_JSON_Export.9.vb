@@ -74,7 +74,7 @@ Partial Module MOD_BIM_JSON_Export
             entityId += 1
 
             ifcContent.AppendLine(String.Format("#{0}= IFCRECTANGLEPROFILEDEF(.AREA.,'CoverPlate_{1}',#{2},{3},{4});",
-                                   entityId, PLATE.TAG,
+                                   entityId, If(PLATE.TAG, "").Replace("'", "''"),
                                    profilePositionId,
                                    platePlanLength.ToString("F6"), platePlanWidth.ToString("F6")))
             Dim profileId As Integer = entityId
