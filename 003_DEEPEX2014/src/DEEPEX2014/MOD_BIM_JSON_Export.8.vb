@@ -542,7 +542,7 @@ Partial Module MOD_BIM_JSON_Export
             Dim plateGUID As String = GenerateIFCGUID()
             Dim plateName As String = String.Format("CoverPlate_{0}_{1}", vc.TAG, vc.CoverPlateTag)
             sb.AppendLine(String.Format("#{0}= IFCPLATE('{1}',#4,'{2}','DeepEX Cover Plate',$,#{3},#{4},$);",
-                               entityId, plateGUID, plateName, plateLocalPlacementId, plateProdDefId))
+                               entityId, plateGUID, plateName.Replace("'", "''"), plateLocalPlacementId, plateProdDefId))
             plateId = entityId
             entityId += 1
 
