@@ -362,7 +362,7 @@ SupportRemoved:
                         If Concave_Pay_Boone_Area < 0 Then
                             Pay_Boone_Area = Total_Horizontal_Area
                             Concave_Pay_Boone_Area = 0
-                            tempECHO += MySpaceS & "* ATTENTION: Wall moves back into retained soil, set concave horizontal volume Ahc= 0 and then Ahs = Aht = " & Math.Round(Concave_Pay_Boone_Area, 3) & P3.GeneralInfo.UnitD & " x " & P3.GeneralInfo.UnitL & vbNewLine
+                            tempECHO += MySpaceS & "* ATTENTION: Wall moves back into retained soil, set concave horizontal volume Ahc= 0 and then Ahs = Aht = " & Math.Round(Pay_Boone_Area, 3) & P3.GeneralInfo.UnitD & " x " & P3.GeneralInfo.UnitL & vbNewLine
 
                             If OptRecordXML Then
                                 MyXML.Add_SimpleText("Warning: Wall moves back into retained soil, concave displacement volume set to zero. Then:")
@@ -496,7 +496,7 @@ SupportRemoved:
                         If OptCantilever = True Then
                             Pay_Boone_Area = Total_Horizontal_Area
                             Concave_Pay_Boone_Area = 0
-                            tempECHO += MySpaceS & "* Wall is cantilever, set concave horizontal volume Ahc= 0 and then Ahs = Aht = " & Math.Round(Concave_Pay_Boone_Area, 3) & P3.GeneralInfo.UnitD & " x " & P3.GeneralInfo.UnitL & vbNewLine
+                            tempECHO += MySpaceS & "* Wall is cantilever, set concave horizontal volume Ahc= 0 and then Ahs = Aht = " & Math.Round(Pay_Boone_Area, 3) & P3.GeneralInfo.UnitD & " x " & P3.GeneralInfo.UnitL & vbNewLine
                             If OptRecordXML Then
                                 MyXML.Add_SimpleEqual("Cantilever wall set concave horizontal volume A", "hc", "0", " and then")
                                 MyXML.Add_SimpleEqual("Sprandel considers all displacement volume A", "hs", Math.Round(Pay_Boone_Area, 6), P3.GeneralInfo.UnitD & "-" & P3.GeneralInfo.UnitL)
@@ -515,7 +515,7 @@ SupportRemoved:
                         If Concave_Pay_Boone_Area < 0 Then
                             Pay_Boone_Area = Total_Horizontal_Area
                             Concave_Pay_Boone_Area = 0
-                            tempECHO += MySpaceS & "* ATTENTION: Wall moves back into retained soil, set concave horizontal volume Ahc= 0 and then Ahs = Aht = " & Math.Round(Concave_Pay_Boone_Area, 3) & P3.GeneralInfo.UnitD & " x " & P3.GeneralInfo.UnitL & vbNewLine
+                            tempECHO += MySpaceS & "* ATTENTION: Wall moves back into retained soil, set concave horizontal volume Ahc= 0 and then Ahs = Aht = " & Math.Round(Pay_Boone_Area, 3) & P3.GeneralInfo.UnitD & " x " & P3.GeneralInfo.UnitL & vbNewLine
 
                             If OptRecordXML Then
                                 MyXML.Add_SimpleText("Warning: Wall moves back into retained soil, concave displacement volume set to zero. Then:")
