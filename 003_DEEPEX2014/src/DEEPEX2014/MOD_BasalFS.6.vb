@@ -320,6 +320,7 @@ Partial Module MOD_BasalFS
                     Dim ILimN As Integer = -1
 
                     Dim FSmin As Double = 1000
+                    Dim veffMin As Double
                     Dim ft As New Footing(False)
                     For i = 0 To maxN
                         If OptRecordXML Then
@@ -365,6 +366,7 @@ Partial Module MOD_BasalFS
                         ' If no value falls below 1000, the function returns the initial -1.
                         If FS_basal_v(i) < FSmin Then
                             ILimN = i
+                            veffMin = veff
                             FS_basal = FS_basal_v(i)
                             FSmin = FS_basal
                         End If
@@ -374,7 +376,7 @@ Partial Module MOD_BasalFS
                     If OptRecordXML And (ILimN >= 0) Then
                         ' ZEIList(ILimN) is reported as the critical elevation.
                         Call MyXML.Add_SimpleText("Critical basal stability at Elevation: " & Math.Round(ZEIList(ILimN), 3) & MyI.UnitL)
-                        Call MyXML.Add_SimpleEqual(GREEK_Sigma, "v.eff", Math.Round(vt, 3), MyI.UnitS & " effective vertical stress at excavation level (at subgrade).")
+                        Call MyXML.Add_SimpleEqual(GREEK_Sigma, "v.eff", Math.Round(veffMin, 3), MyI.UnitS & " effective vertical stress at excavation level (at subgrade).")
 
 
                         Dim e(2) As String, m(2) As String, p(2) As String, o(2) As String, r(1) As String, n(1) As String, D(1) As String, u(1) As String
