@@ -80,7 +80,7 @@ Partial Module MOD_BoreholeLogTemplate
             For i = 0 To BoreholeTemplates.Count - 1
                 If MyTag <> "" Then If BoreholeTemplates(i).Tag = MyTag Then Return i
             Next
-            If optionReturnBaseIfNoMatch = True Then Return 0 Else Return 0
+            If optionReturnBaseIfNoMatch = True Then Return 0 Else Return -1
         End Function
 
         ''' <summary>
@@ -312,6 +312,12 @@ Partial Module MOD_BoreholeLogTemplate
             Me.Width *= x
             Me.HeaderHeight *= y
             Me.HeaderHeight2ndPage *= y
+            If RescaleFont Then
+                ' As for header texts, the fonts follow the smaller factor.
+                Dim Minf As Double = Math.Min(x, y)
+                Me.MyFont = New Font(Me.MyFont.FontFamily, CSng(Me.MyFont.Size * Minf), Me.MyFont.Style)
+                Me.HeaderFont = New Font(Me.HeaderFont.FontFamily, CSng(Me.HeaderFont.Size * Minf), Me.HeaderFont.Style)
+            End If
         End Sub
 
         Public Sub ResetColumnUnits(ByRef MyI As MODprojectInfo.ProjectInformation)
