@@ -669,7 +669,7 @@ Public Module MOD_BoringClass
             X *= U.L
             Y *= U.L
             Z *= U.L
-            TotalDepth *= U.L
+            If TotalDepth IsNot Nothing Then TotalDepth *= U.L
             HoleSize *= U.D
 
             For J = 1 To NL
@@ -809,6 +809,7 @@ Public Module MOD_BoringClass
             If DetectPathPlan.IsSelected Then
                 Dim Pn2 As New Pen(Color.Cyan, 2)
                 g.DrawPath(Pn2, DetectPathPlan.GRP)
+                Pn2.Dispose()
             End If
             Dim Ts As Integer = Math.Min(R, 15)
             If Ts > 2 Then
@@ -816,8 +817,10 @@ Public Module MOD_BoringClass
                 ' the right of the symbol.
                 Dim F As New Font("Arial", R, FontStyle.Regular)
                 g.DrawString(Name, F, BR, Xp + 3, Yp - R - Ts)
+                F.Dispose()
 
             End If
+            BR.Dispose() : BrBACK.Dispose() : Pn.Dispose()
 
         End Sub
         Public Sub DrawPlanCircleNoFillCross(ByRef g As Graphics, ByRef BackColor As Color, ByRef FrontColor As Color, ByRef MyG As GraphSetting, ByRef Xo As Integer, ByRef Yo As Integer, ByRef MyI As ProjectInformation, ByVal OptUseXoYo As Boolean)
@@ -850,13 +853,16 @@ Public Module MOD_BoringClass
             If DetectPathPlan.IsSelected Then
                 Dim Pn2 As New Pen(Color.Cyan, 2)
                 g.DrawPath(Pn2, DetectPathPlan.GRP)
+                Pn2.Dispose()
             End If
             Dim Ts As Integer = Math.Min(R, 15)
             If Ts > 2 Then
                 Dim F As New Font("Arial", R, FontStyle.Regular)
                 g.DrawString(Name, F, BR, Xp + 3, Yp - R - Ts)
+                F.Dispose()
 
             End If
+            BR.Dispose() : BrBACK.Dispose() : Pn.Dispose()
         End Sub
         Public Sub DrawPlanCircleNoFillX(ByRef g As Graphics, ByRef BackColor As Color, ByRef FrontColor As Color, ByRef MyG As GraphSetting, ByRef Xo As Integer, ByRef Yo As Integer, ByRef MyI As ProjectInformation, ByVal OptUseXoYo As Boolean)
             Dim Xp As Integer = CInt(Xo + (X - MyG.Xmin) * MyG.ScaleX)
@@ -894,13 +900,16 @@ Public Module MOD_BoringClass
             If DetectPathPlan.IsSelected Then
                 Dim Pn2 As New Pen(Color.Cyan, 2)
                 g.DrawPath(Pn2, DetectPathPlan.GRP)
+                Pn2.Dispose()
             End If
             Dim Ts As Integer = Math.Min(R, 15)
             If Ts > 2 Then
                 Dim F As New Font("Arial", R, FontStyle.Regular)
                 g.DrawString(Name, F, BR, Xp + 3, Yp - R - Ts)
+                F.Dispose()
 
             End If
+            BR.Dispose() : BrBACK.Dispose() : Pn.Dispose()
         End Sub
         Public Sub DrawPlanCircleFillDiagX(ByRef g As Graphics, ByRef BackColor As Color, ByRef FrontColor As Color, ByRef MyG As GraphSetting, ByRef Xo As Integer, ByRef Yo As Integer, ByRef MyI As ProjectInformation, ByVal OptUseXoYo As Boolean)
             Dim Xp As Integer = CInt(Xo + (X - MyG.Xmin) * MyG.ScaleX)
@@ -939,13 +948,16 @@ Public Module MOD_BoringClass
             If DetectPathPlan.IsSelected Then
                 Dim Pn2 As New Pen(Color.Cyan, 2)
                 g.DrawPath(Pn2, DetectPathPlan.GRP)
+                Pn2.Dispose()
             End If
             Dim Ts As Integer = Math.Min(R, 15)
             If Ts > 2 Then
                 Dim F As New Font("Arial", R, FontStyle.Regular)
                 g.DrawString(Name, F, BR, Xp + 3, Yp - R - Ts)
+                F.Dispose()
 
             End If
+            BR.Dispose() : BrBACK.Dispose() : Pn.Dispose()
         End Sub
         Public Shared Sub DrawPlanBorings(ByRef B As List(Of Boring), ByRef g As Graphics, ByRef MyG As GraphSetting, ByRef Xo As Integer, ByRef Yo As Integer, ByRef ShowTransp As Boolean, ByRef TransLevel As Integer, ByRef MyI As ProjectInformation)
             For I = 1 To B.Count - 1
@@ -1105,6 +1117,7 @@ Public Module MOD_BoringClass
             Next
             P = -1
             For Each G In GeoUnits
+                P += 1
                 G.WriteToXML(w, P)
             Next
             P = -1
