@@ -193,6 +193,7 @@ Public Module MOD_BuildingDamageCostProfile
             NAME = "Burland-Maier 2018-UK"
             GeneralPropertyCostPerUnitArea = 2400
             CurrencyDescribe = "GBP"
+            AreaUnits = "m2"
 
             Dim cat1 As New BuildingDamageCostCategory
             Dim cat2 As New BuildingDamageCostCategory
