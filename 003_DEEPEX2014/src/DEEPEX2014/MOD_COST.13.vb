@@ -82,7 +82,7 @@ Partial Module MOD_COST
                MyI, _
                DS.Staging(0).RT_Wal, _
                False, _
-               OptUseUserLength, UserLength <> 0, _
+               OptUseUserLength, UserLength, _
                DS.Staging(0).Wres, _
                DS.Staging(0).MyWall.L, _
                DS.Staging(0).MyWall, _
@@ -144,7 +144,7 @@ Partial Module MOD_COST
                    MyI, _
                    DS.Staging(1).RT_Wal, _
                    False, _
-                   OptUseUserLength, UserLength <> 0, _
+                   OptUseUserLength, UserLength, _
                    DS.Staging(K).Wres, _
                    DS.Staging(K).MyWall.L, _
                    DS.Staging(K).MyWall, _
@@ -157,7 +157,7 @@ Partial Module MOD_COST
 
 
         'write the total wall cost to staging for the purpose of optimization:
-        Cost_AddAllWallElements(DS, MyN, C, DS.Staging(0).S(MyN).Cost_S, Minst, MMat, B, MyI, OptUseUserLength, UserLength <> 0, P3)
+        Cost_AddAllWallElements(DS, MyN, C, DS.Staging(0).S(MyN).Cost_S, Minst, MMat, B, MyI, OptUseUserLength, UserLength, P3)
 
         ' Runs after every wall section has been merged, so the wall totals are complete before
         ' the stage total is formed.
@@ -239,7 +239,7 @@ Partial Module MOD_COST
                MyI, _
                DS.Staging(0).RT_Wal, _
                False, _
-               OptUseUserLength, UserLength <> 0, _
+               OptUseUserLength, UserLength, _
                DS.Staging(0).Wres, _
                DS.Staging(0).MyWall.L, _
                DS.Staging(0).MyWall, _
@@ -301,7 +301,7 @@ Partial Module MOD_COST
                            MyI, _
                            DS.Staging(1).RT_Wal, _
                            False, _
-                           OptUseUserLength, UserLength <> 0, _
+                           OptUseUserLength, UserLength, _
                            DS.Staging(K).Wres, _
                            DS.Staging(K).MyWall.L, _
                            DS.Staging(K).MyWall, _
@@ -339,7 +339,7 @@ Partial Module MOD_COST
                            MyI, _
                            DS.Staging(1).RT_Wal, _
                            False, _
-                           OptUseUserLength, UserLength <> 0, _
+                           OptUseUserLength, UserLength, _
                            DS.Staging(K).Wres, _
                            DS.Staging(K).MyWall.L, _
                            DS.Staging(K).MyWall, _
@@ -354,7 +354,7 @@ Partial Module MOD_COST
 
 
         'write the total wall cost to staging for the purpose of optimization:
-        Cost_AddAllWallElements(DS, MyN, C, DS.Staging(0).S(MyN).Cost_S, Minst, MMat, B, MyI, OptUseUserLength, UserLength <> 0, P3)
+        Cost_AddAllWallElements(DS, MyN, C, DS.Staging(0).S(MyN).Cost_S, Minst, MMat, B, MyI, OptUseUserLength, UserLength, P3)
 
 
         ' Runs after all wall sections have been merged into wall zero.
