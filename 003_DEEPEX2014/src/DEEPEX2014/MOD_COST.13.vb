@@ -260,9 +260,10 @@ Partial Module MOD_COST
             ' Index 0 is the base wall, so sections run 1 to GetNumberOfWalls inclusive.
             For K As Integer = 1 To DS.GetNumberOfWalls
 
+                MaxExcK = 0
                 For N = 0 To MyN
-                    ' MaxExcK carries over between sections.
-                    MaxExcK = Math.Max(MaxExcK, DS.Staging(1).MyWall.Top - DS.Staging(K).Wres.RES.EL(DS.Staging(K).Wres.RES.iExc(N)))
+                    ' MaxExcK is reset for each section and measured from its own wall top.
+                    MaxExcK = Math.Max(MaxExcK, DS.Staging(K).MyWall.Top - DS.Staging(K).Wres.RES.EL(DS.Staging(K).Wres.RES.iExc(N)))
                 Next
 
 
