@@ -1272,7 +1272,7 @@ stopfunction:
                                 intersectionRoadAtoAb.Add(returnnodesAtoAb(m))
                             Next
 
-                            ResultsAB = GetIfRoadsIntersectionPoint(RoadIndexA, foundA(iN_sync))
+                            ResultsAB = GetIfRoadsIntersectionPoint(RoadIndexB, foundB(isync))
                             Dim intersectionA As New List(Of NODE)
                             Dim returnnodesAAbtoA As New List(Of NODE)
                             intersectionA = GetIntermidiatepointsfromroads(foundBIntersectionListnodes(isync), ResultsAB(0), Me.Roads(foundB(isync)))
