@@ -729,7 +729,7 @@ Partial Module MOD_Concrete
 
                             TempAsmax = Concrete_Asmax_Comp(0, CopySection)
 
-                            If (CopySection.RStop(0).Ast + CopySection.RStop(0).Ast) > TempAsmax Then
+                            If (CopySection.RStop(0).Ast + CopySection.RSbot(0).Ast) > TempAsmax Then
 
                                 bOK(I) = False
 
