@@ -350,7 +350,7 @@ REVIEW_AssumptionConcrete:
                                     Pi = Pu_RectSlab(tempS, MDemand, PuDemand, MUDemand, 1)
                                 Else
                                     'Find Max moment for CIRCULAR sections
-                                    MUDemand = CIRCOL_Mult(tempS, UnitSys, P, tempS.IsSpiral, tempS.Fy, tempS.Rv.Ast, E, PI0)
+                                    MUDemand = CIRCOL_Mult(tempS, 1, P, tempS.IsSpiral, tempS.Fy, tempS.Rv.Ast, E * UnitSchema.E, PI0)
 
                                     Pi = 1
                                 End If
