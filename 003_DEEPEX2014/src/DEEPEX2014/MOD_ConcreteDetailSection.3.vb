@@ -155,6 +155,10 @@ Partial Module MOD_ConcreteDetailSection
                         dxHR = dxHR / (NXL + 1)
                         S2 = (BsXL2 + dxHR * Math.Max(NXL / 2, 1))
                         S1 = (BsXR2 - dxHR * Math.Max(NXL / 2, 1))
+                        If Not IsEven(NXL) Then
+                            S2 = S2 - dxHR / 2
+                            S1 = S1 + dxHR / 2
+                        End If
                     Else
                         dxHR = dxHR / (NXL + 1)
                         ' When both rows have interior bars, the narrower pair wins (the larger
@@ -249,7 +253,7 @@ Partial Module MOD_ConcreteDetailSection
                     End If
                 Next
 
-                If NXR = 0 And NXL = 0 Then Exit Sub
+                If NXR <= 1 And NXL <= 1 Then Exit Sub
                 dxLR = YH - (YL)
                 dxHR = (YH) - YL
 
