@@ -271,15 +271,15 @@ Partial Module MOD_Concrete
 
                 If MyI.UnitSystem >= 2 Then
 
-                    ' Converter from the project system to system 1; lengths divide by D, forces
+                    ' Converter from the project system to system 1; lengths multiply by D, forces
                     ' multiply by F and moments by M.
                     UnitSchema = DetermineUnitConvertor(UnitConvert(MyI.UnitSystem - 1), UnitConvert(0))
                     ' PI0 describes system 1 and goes to CIRCOL_Mult so its results match the
                     ' converted section.
                     ResetProjectInfo(PI0, 1)
 
-                    dTemp = DSslab / UnitSchema.D
-                    HMAX = Dmax / UnitSchema.D
+                    dTemp = DSslab * UnitSchema.D
+                    HMAX = Dmax * UnitSchema.D
 
                     InputM = InputM * UnitSchema.F
                     M = M * UnitSchema.M
