@@ -423,9 +423,9 @@ Line1: ReturnMomentFromNodeLine = 0
                     For I = 0 To MyRBprestress.GetUpperBound(0)
                         If CS.PRS.PrestressMatType = 0 Then
                             MyRBprestress(I).Pe = 0.75 * MyRBprestress(I).Pu_strand
-                        ElseIf CS.PRS.PrestressMatIndex = 1 Then
+                        ElseIf CS.PRS.PrestressMatType = 1 Then
                             MyRBprestress(I).Pe = 0.65 * MyRBprestress(I).Pu_strand
-                        ElseIf CS.PRS.PrestressMatIndex = 2 Then
+                        ElseIf CS.PRS.PrestressMatType = 2 Then
                             MyRBprestress(I).Pe = 0.7 * MyRBprestress(I).Pu_strand
 
                         End If
