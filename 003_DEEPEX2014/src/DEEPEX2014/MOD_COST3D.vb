@@ -1128,7 +1128,7 @@ L0:
             Dim J As Integer = Math.Min(MyN1, S3.Zuser.GetUpperBound(0))
             Dim ZMIN As Double = S3.Zuser(J)
             For I = 0 To J
-                ZMIN = Math.Min(ZMIN, S3.Zuser(J))
+                ZMIN = Math.Min(ZMIN, S3.Zuser(I))
             Next
             Dim Lrock As Double = LrockToZ(B, S3.Zuser(0), ZMIN, P3)
             Dim A As Double = Surface3Darea(S3, PER, NN, NV)
