@@ -1600,7 +1600,7 @@ L0:
                 Else
                     NPUMPS = NWIDE / C.C_WTR.Pumps_Nwell
                     If NWIDE > 0 Then
-                        NPUMPS = Math.Max(NWIDE, 1.0#)
+                        NPUMPS = Math.Max(NPUMPS, 1.0#)
                         BC = NPUMPS
                         If BC <> NPUMPS Then NPUMPS = Int(NPUMPS + 1)
                     End If
