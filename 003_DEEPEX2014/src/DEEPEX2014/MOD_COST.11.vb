@@ -940,7 +940,7 @@ Partial Module MOD_COST
                 If Iarea(i) > 0 Then
                     ' Tie weight is the reinforcement area times Lfree times Mties times g times
                     ' ConvDX squared, multiplied by the install count.
-                    WStiesG2(i) = P3.Slabs(SP(i).Index).RSbot(0).Ast + P3.Slabs(SP(i).Index).RSbot(0).Ast
+                    WStiesG2(i) = P3.Slabs(SP(i).Index).RSbot(0).Ast + P3.Slabs(SP(i).Index).RStop(0).Ast
                     WStiesG(i) = WStiesG2(i) * SP(i).Lfree * C.C_SLB.Mties * Conv2
                     WStiesG(i) *= Iarea(i)
                     WR += WStiesG(i)
