@@ -345,7 +345,6 @@ L0:
             CS(0).Tf = 0
             CS(0).Tw = 25
             CS(0).Bf = 0
-            CS(0).Tw = 25
             CS(0).H = 65
             ' 1625 is 25 × 65, the area of a 25 wide rectangle with H = 65.
             CS(0).A = 1625
@@ -412,7 +411,6 @@ L0:
             CS(1).Tf = 20
             CS(1).Tw = 25.0#
             CS(1).Bf = 100.0#
-            CS(1).Tw = 25.0#
             CS(1).H = 65
             CS(1).A = 0
             CS(1).Position = 0
@@ -474,7 +472,6 @@ L0:
             CS(2).Tf = 20
             CS(2).Tw = 25.0#
             CS(2).Bf = 25.0#
-            CS(2).Tw = 25.0#
             CS(2).H = 65
             CS(2).A = 0
             CS(2).Position = 0
@@ -535,7 +532,6 @@ L0:
             CS(3).Tf = 20
             CS(3).Tw = 25.0#
             CS(3).Bf = 100.0#
-            CS(3).Tw = 25.0#
             CS(3).H = 65
             CS(3).A = 0
             CS(3).Position = 0
