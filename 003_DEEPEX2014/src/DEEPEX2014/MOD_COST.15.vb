@@ -434,7 +434,7 @@ Partial Module MOD_COST
         Finally
             Pen_Black.Dispose()
             For NE = 0 To 5
-                If myPen(NE).MyPen IsNot Nothing Then myPen(NE).MyPen.Dispose()
+                myPen(NE).MyPen.Dispose()
             Next NE
             If GraphData1.MajorGridPenX IsNot Nothing Then GraphData1.MajorGridPenX.Dispose()
             If GraphData1.MinorGridPenX IsNot Nothing Then GraphData1.MinorGridPenX.Dispose()
