@@ -179,6 +179,7 @@ Module MOD_CustomGraphs
                 Next i
             End If
             g2.MyDrawSettings = g1.MyDrawSettings
+            g2.MyDate = g1.MyDate
         End Sub
 
         ''' <summary>
