@@ -31,7 +31,7 @@ Partial Module MOD_DesignSectionClass
             End If
 
             ST(MyN).FlowNetIsCalculated = False
-            ST(MyN).IncludeInReport = ST(N_Prev).IncludeInReport
+            If N_Prev >= 0 Then ST(MyN).IncludeInReport = ST(N_Prev).IncludeInReport
 
             ' Each Try isolates one item type, so a failure is discarded and later types still get
             ' their stage. Within one block, an exception stops the remaining items of that type.
