@@ -174,9 +174,25 @@ restartK:
 
                 ' HORIZONTAL
 
+                If x1 > x2 Then
+                    If x2 < R.xLeft And x1 > R.xRight Then
+                        ret(0).x2 = R.xRight
+                        ret.Add(Clone)
+                        ret(1).x1 = R.xLeft
+                        ret(1).x2 = x2
+                    ElseIf x1 > R.xRight Then
+                        ret(0).x2 = R.xRight
+                    Else
+                        ret(0).x1 = R.xLeft
+                    End If
+
+                    Return ret
+
+                End If
+
                 If x1 < R.xLeft And x2 > R.xRight Then
-                    ' The split and trims for horizontal lines treat x1 as the left end and x2 as
-                    ' the right end.
+                    ' From here on, the split and trims for horizontal lines treat x1 as the left
+                    ' end and x2 as the right end.
                     ret(0).x2 = R.xLeft
                     ret.Add(Clone)
                     ret(1).x1 = R.xRight
