@@ -768,6 +768,7 @@ Partial Module MOD_DeepCalculator
             ' the intervals exactly cover the range even when DZ does not divide it: a range of 6
             ' with DZ 0.7 gives 8.57, rounded to 9 intervals of 0.667.
             NumberOfRectangles = CInt((ELtop - ELbot) / DZ)
+            If NumberOfRectangles = 0 Then NumberOfRectangles = 1
         End If
 
         Dim MyS As MODsoils.Soil
@@ -829,6 +830,7 @@ Partial Module MOD_DeepCalculator
             DZ = (ELtop - ELbot)
         Else
             NumberOfRectangles = CInt((ELtop - ELbot) / DZ)
+            If NumberOfRectangles = 0 Then NumberOfRectangles = 1
         End If
         Dim MyS As MODsoils.Soil
         Dim Sv, uu, ELt As Double
