@@ -231,7 +231,7 @@ Partial Module MOD_DeepCalculator
 
             MyS(I) = SVE(P3.Slabs, MyN, MyX(I), MyY(I), MyY_Water(I), 0, MyST, MyB, MyW, False, MyU, MySoils, DS, True, UseCustomLineMode, tempUserCode, True, P3)
 
-            If X1 >= 0 Then
+            If X1 >= X0 Then
                 MyU_TOE(I) = Water_UatXYZ(MyN, GWT, MyW, MyST, MySTF, Math.Min(MyX(I), cutoffx), MyY(I), 0, MyU, DS.ProjectInfo, DS, Wres, P3)
             Else
                 MyU_TOE(I) = Water_UatXYZ(MyN, GWT, MyW, MyST, MySTF, Math.Max(MyX(I), cutoffx), MyY(I), 0, MyU, DS.ProjectInfo, DS, Wres, P3)
@@ -246,7 +246,7 @@ Partial Module MOD_DeepCalculator
             End If
 
             MyY_Surface(I) = Y_Surface(MyN, MyX(I), MyST, MyW, P3, False)
-            If X1 >= 0 Then
+            If X1 >= X0 Then
                 MyU_SKIN(I) = Math.Max(0, Water_U(MyN, GWT, Math.Min(MyX(I), cutoffx), MyY_Surface(I), MyW.X, MyU, DS.ProjectInfo, DS))
             Else
                 MyU_SKIN(I) = Math.Max(0, Water_U(MyN, GWT, Math.Max(MyX(I), cutoffx), MyY_Surface(I), MyW.X, MyU, DS.ProjectInfo, DS))
@@ -259,7 +259,7 @@ Partial Module MOD_DeepCalculator
             MyBeta(I - 1) = Math.Atan((MyY(I) - MyY(I - 1)) / MyDeltaX)
             MytanB_SKIN(I - 1) = Math.Atan((MyY_Surface(I) - MyY_Surface(I - 1)) / MyDeltaX)
 
-            If X1 >= 0 Then
+            If X1 >= X0 Then
                 MyF2(I) = Water_LineF(MyN, GWT, MyW, MyST, Math.Min(MyX(I), cutoffx), MyY(I), Math.Min(MyX(I), cutoffx), MyY_Surface(I), 1, MyU, DS.ProjectInfo, DS, Wres, P3, MySTF)
             Else
                 MyF2(I) = Water_LineF(MyN, GWT, MyW, MyST, Math.Max(MyX(I), cutoffx), MyY(I), Math.Max(MyX(I), cutoffx), MyY_Surface(I), 1, MyU, DS.ProjectInfo, DS, Wres, P3, MySTF)
