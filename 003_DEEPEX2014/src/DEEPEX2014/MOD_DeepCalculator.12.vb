@@ -107,7 +107,7 @@ Partial Module MOD_DeepCalculator
         FR(N_Slices) = MySoilAT(N_Slices).FR * Math.PI / 180   'friction angle (radians)
 
         CHPHI(N_Slices) = Water_EL(MyN, GWT, X(N_Slices), MyW.RES.x, DS.Staging(0).S(MyN))
-        U_center(N_Slices) = SVE(P3.Slabs, MyN, X(N_Slices), Y_Slice(N_Slices), Y_Slice(N_Slices), 0, MyST, MyB, MyWinst, False, Units, MySoils, DS, True, UseCustomLineMode, tempUserCode, True, P3)
+        U_center(N_Slices) = SVE(P3.Slabs, MyN, X(N_Slices), Y_Slice(N_Slices), CHPHI(N_Slices), 0, MyST, MyB, MyWinst, False, Units, MySoils, DS, True, UseCustomLineMode, tempUserCode, True, P3)
         ' XHold is the outer end of the surface profile on the side toward PT. Water lookups clamp
         ' x to it so they never go past the defined surface.
         If PT.X >= X0 Then
