@@ -231,7 +231,7 @@ Partial Module MOD_DeepCalculator
                                 If ZL = myW.RES.x Then ZL2 = myW.RES.x - 0.05 * myW.RES.L
                             End If
 
-                            t0 = myW.RES.x - (ZL2 + ZL) / 2
+                            t0 = (ZL2 + ZL) / 2
 
                             ' Left trials lie at RES.x minus the offset and are scanned from the
                             ' far bound toward the wall with a positive step. The offset is stored
@@ -304,7 +304,7 @@ Partial Module MOD_DeepCalculator
                 ELsurf = myST.SurfaceL(myST.SurfaceL.GetUpperBound(0)).Y
                 ' Force from soil above the active wall top, computed only when that top lies
                 ' below the surface. It is added to Ys from the surcharge node down.
-                If myST.WallTopActive < ELsurf Then ActiveP_Left = ActiveP_LevelGround(MyN, myST.SurfaceL(myST.SurfaceL.GetUpperBound(0)).X, ELsurf, myST.WallTopActive, 0.25, DS, 0, 0, MyWinst, WR, MyB, MySoils, tempUserCode, UseCustomLineMode, myST, P3)
+                If myST.WallTopActive < ELsurf Then ActiveP_Left = ActiveP_LevelGround(MyN, myST.SurfaceL(myST.SurfaceL.GetUpperBound(0)).X, ELsurf, myST.WallTopActive, 0.25, DS, 0, 0, MyWinst, WL, MyB, MySoils, tempUserCode, UseCustomLineMode, myST, P3)
 
                 ' Stage copy with each surface flattened to two points at one elevation: the left
                 ' at its last point's elevation, the right at its first. SVE therefore sees level
@@ -429,7 +429,7 @@ Partial Module MOD_DeepCalculator
                     If PA_Wedge(i) > 0 Then
                         smallTrib = Max(PA_Wedge(i) - PA_Wedge(i - 1), 0)
                         ddxx = myW.RES.EL(i - 1) - myW.RES.EL(i)
-                        SpringPressuretoOriginalLeft(i) = Max(smallTrib * 2 / ddxx - SpringPressuretoOriginalRight(i - 1), 0)
+                        If ddxx <> 0 Then SpringPressuretoOriginalLeft(i) = Max(smallTrib * 2 / ddxx - SpringPressuretoOriginalRight(i - 1), 0)
                         If DR_Side <= 0 Then
                             If myW.SpLI(i).SoilIndex(MyN) = myW.SpLJ(i).SoilIndex(MyN) Then
                                 SpringPressuretoOriginalRight(i) = SpringPressuretoOriginalLeft(i)
