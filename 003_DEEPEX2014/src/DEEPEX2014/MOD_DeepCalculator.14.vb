@@ -133,7 +133,7 @@ Partial Module MOD_DeepCalculator
             End If
 
             tempYTC(I) = Y_Surface(MyN, tempDX(I), MyST, MyWinst, P3, False)
-            If X1 >= 0 Then
+            If X1 >= X0 Then
                 tempFW(I) = Math.Max(0, Water_U(MyN, GWT, Math.Min(tempDX(I), tempXmax), tempYTC(I), MyW.RES.X, MyU, DS.ProjectInfo, DS))
             Else
                 tempFW(I) = Math.Max(0, Water_U(MyN, GWT, Math.Max(tempDX(I), tempXmax), tempYTC(I), MyW.RES.X, MyU, DS.ProjectInfo, DS))
