@@ -296,7 +296,7 @@ NextElevationR:
                             If dALL = myW.RES.X Then dALL = myW.RES.X - 0.01
                             If dC1 = myW.RES.X Then dALL = myW.RES.X - 0.05 * myW.RES.L
                         End If
-                        Xop1 = myW.RES.X - (dALL + dC1) / 2
+                        Xop1 = (dALL + dC1) / 2
 
                         ' The trials here step forward, from the far left limit toward the wall.
                         For dx1 = myW.RES.X - dALL To myW.RES.X - dC1 Step sw
@@ -308,7 +308,7 @@ NextElevationR:
                             SlidingTemp = New MOD_SlopeStabl.SlidingSurface
                             Dim mSet2 As MOD_SlopeActivePassive.ActivePassivePressureCalculator
                             mSet2 = New MOD_SlopeActivePassive.ActivePassivePressureCalculator With {.nP = 4}
-                            mSet2.SetCriticalSearchSettings(SlidingParams, WedgeLine.PT(0).Y, MyST.SurfaceR(0).Y, 1, MyST.SurfaceR(0).X, DS.ProjectInfo)
+                            mSet2.SetCriticalSearchSettings(SlidingParams, WedgeLine.PT(0).Y, MyST.SurfaceL(MyST.SurfaceL.GetUpperBound(0)).Y, -1, MyST.SurfaceL(MyST.SurfaceL.GetUpperBound(0)).X, DS.ProjectInfo)
                             SlidingParams.AnalyzeActiveSurfaceAutoIterationFull(MyN, DS, tempUserCode, -1, MyB, MySoils,
                                                                                 MOD_DrawDeepEX2D.nWINDEX, SlidingTemp, TXT_Up, UserSoilCase1,
                                                                                 UseCustomLineMode, ASx, AsY,
@@ -398,7 +398,7 @@ NextElevationR:
             ' it (dProp) is later added to the cumulative force from the surface node downward.
             If MyST.WallTopActive < dAd Then
 
-                dProp = ActiveP_LevelGround(MyN, MyST.SurfaceL(MyST.SurfaceL.GetUpperBound(0)).X, dAd, MyST.WallTopActive, 0.25, DS, 0, 0, MyWinst, APbeyondR, MyB, MySoils,
+                dProp = ActiveP_LevelGround(MyN, MyST.SurfaceL(MyST.SurfaceL.GetUpperBound(0)).X, dAd, MyST.WallTopActive, 0.25, DS, 0, 0, MyWinst, APbeyondL, MyB, MySoils,
                                             tempUserCode, UseCustomLineMode, MyST, P3) 'COLH = AP
             End If
 
