@@ -142,7 +142,7 @@ REDOLOOP2:
             tempS = (myST.SurfaceR(0).X + XR_Scan + myST.SurfaceR(0).X + XL_Scan) / 2
             ' The search starts at one Rankine width out from the first point of the right
             ' surface. The two side probes are placed one tenth of the window apart.
-            tempS = myST.SurfaceR(0).X + (myW.RES.EL(i_root) - myW.RES.EL(i)) * Math.Tan(Math.PI / 4 - myW.SpLJ(i).Fr(MyN) / 2)
+            tempS = myST.SurfaceR(0).X + (myW.RES.EL(i_root) - myW.RES.EL(i)) * Math.Tan(Math.PI / 4 - myW.SpRJ(i).Fr(MyN) / 2)
             Zdelp = Math.Abs(XR_Scan - XL_Scan) / 10 '0.125 is good
             maxX = tempS - Zdelp / 2
             MaxY = tempS + Zdelp / 2
