@@ -203,11 +203,11 @@ SkipDS:
 
                     If MOD_LoadTypes.LoadType.IsPermanent(L(i).Type) Then
                         TotalSZ = TotalSZ + Temp * MyLoadFactorSoilI
-                    Else
-                        TotalSZ = TotalSZ + Temp * MyLoadFactorSoilI
                         ' qPermCalc is ByRef and never reset here, so the caller sets its starting
                         ' value.
                         qPermCalc = qPermCalc + Temp * MyLoadFactorSoilI
+                    Else
+                        TotalSZ = TotalSZ + Temp * MyLoadFactorSoilI
                     End If
                 End If
             Next i
