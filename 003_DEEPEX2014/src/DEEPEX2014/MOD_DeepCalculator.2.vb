@@ -290,8 +290,8 @@ E123:
 
             Try
                 MyProjectInfo = DS.ProjectInfo
-                ' An exception here is swallowed, so ReqWall_IsDetermined(0) keeps the value it
-                ' had before this call.
+                ' An exception here marks ReqWall_IsDetermined(0) False, so the old section is
+                ' not copied as if the redesign had succeeded.
                 DS.ReqWall_IsDetermined(0) = MOD_Walls.Redesign_Wall_WithSupports(DS.Staging(0).MyWall,
                                                                                   DS.Staging(0).S,
                                                                                   DS.Supports,
@@ -305,6 +305,7 @@ E123:
                                                                                   P3,
                                                                                   -1)
             Catch ex As Exception
+                DS.ReqWall_IsDetermined(0) = False
 
             End Try
             Try
@@ -377,6 +378,7 @@ E123:
                                                                                        -1)
 
                 Catch ex As Exception
+                    DS.ReqWall_IsDetermined(0) = False
 
                 End Try
                 Try
@@ -450,6 +452,7 @@ E24:
                                                                                            P3,
                                                                                            -1)
                 Catch ex As Exception
+                    DS.ReqWall_IsDetermined(1) = False
 
                 End Try
                 Try
@@ -513,6 +516,7 @@ E24:
                                                                                            P3,
                                                                                            -1)
                     Catch ex As Exception
+                        DS.ReqWall_IsDetermined(1) = False
 
                     End Try
                     Try
