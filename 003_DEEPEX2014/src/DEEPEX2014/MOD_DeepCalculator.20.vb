@@ -88,14 +88,14 @@ TerzaghiApproach:
                     'Terzaghi Theory practice of soil mechanism 1967, page 78
                     MyXML.Add_SimpleText("m is smaller equal than 0.4, thus:")
                     ' Example with Hwall = 10, DX = 2 and DZ = 5: m = 0.2 and n = 0.5, so MyQ1 =
-                    ' 0.02 * MyPZ * 0.5 / 0.41 ^ 3 = 0.145 MyPZ.
-                    MyQ1 = 0.2 * MyPZ / Hwall * n / (0.16 + n ^ 2) ^ 3
+                    ' 0.02 * MyPZ * 0.5 / 0.41 ^ 2 = 0.0595 MyPZ.
+                    MyQ1 = 0.2 * MyPZ / Hwall * n / (0.16 + n ^ 2) ^ 2
                     ReDim namings(1), subscripts(1), suscripts2(3), superscripts(1), powertypes(3), postfix(3), numPrefix(1), denPrefix(3)
                     namings(0) = "2 P" : subscripts(0) = "z"
                     namings(1) = "n"
                     postfix(0) = "H" : powertypes(0) = "wall"
                     postfix(1) = "(0.16 +" : postfix(2) = "n" : suscripts2(2) = "2"
-                    postfix(3) = ")" : suscripts2(3) = "3"
+                    postfix(3) = ")" : suscripts2(3) = "2"
 
                     MyXML.Add_FractionGeneric("Produced surcharge q", "h", numPrefix, namings, subscripts, superscripts, denPrefix, postfix, powertypes, suscripts2, Math.Round(MyQ1, 3), MyI.UnitS)
 
@@ -304,7 +304,7 @@ BoussinesqSubTerm:
 
         If IsSurface Then 'XXX ACHTUNG VALIDATED ONLY TO BLUMS EXAMPLE
             d = (DX ^ 2 + DZ ^ 2) ^ 2
-            MyQZ = MyQZ + 2 * MyPX * DX ^ 3 / ((Math.PI) * d)
+            MyQZ = MyQZ + 2 * MyPX * DX * DZ ^ 2 / ((Math.PI) * d)
         Else
             'continue from before
             m = DX ^ 2 + DZ ^ 2
@@ -339,9 +339,9 @@ BoussinesqSubTerm:
 
             Select Case Type
                 Case 0
-                    ' VB evaluates / and * left to right, so "(m + 1) / 2 * m" is ((m + 1) / 2) *
-                    ' m. With v = 0.3, m = 2.333, so the factor is 1.667 * 2.333 = 3.889.
-                    thZX1 = Pz / Math.PI * ((m + 1) / 2 * m * ((z - d) ^ 3 / r ^ 4 + _
+                    ' The factor is (m + 1) / (2 * m). With v = 0.3, m = 2.333, so the factor is
+                    ' 3.333 / 4.667 = 0.714.
+                    thZX1 = Pz / Math.PI * ((m + 1) / (2 * m) * ((z - d) ^ 3 / r ^ 4 + _
                                                                (z + d) * ((z + d) ^ 2 + 2 * d * z) / rl ^ 4 - _
                                                                8 * d * z * (d + z) * x ^ 2 / rl ^ 6) + (m - 1) / (4 * m) * _
                                     ((z - d) / r ^ 2 + (3 * z + d) / rl ^ 2 - 4 * z * x ^ 2 / rl ^ 4))
@@ -399,8 +399,8 @@ BoussinesqSubTerm:
 
 
         For SN = 0 To Index
-            ' The copy is used only for the test below, and the call receives the original
-            ' DS.Surcharges(SN). Only surcharges with a nonzero horizontal value at either end in
+            ' The copy is used for the test below and is the surcharge passed to the call. Only
+            ' surcharges with a nonzero horizontal value at either end in
             ' stage MyN are processed.
             Dim MyLocalSurcharge As New MOD_StripSurcharges.Surcharge
             DS.Surcharges(SN).Copy(MyLocalSurcharge)
@@ -412,7 +412,7 @@ BoussinesqSubTerm:
             ' Or evaluates both sides, unlike OrElse, and that is harmless because both are plain
             ' reads.
             If (MyLocalSurcharge.Qx(0, MyN) <> 0 Or MyLocalSurcharge.Qx(1, MyN) <> 0) Then
-                Calculate_StripSurcharge(MyN, MyW, MyST, Windex, DS, TempUserCode, SoilCase1, EchoString, DR_Side, UseStandardFactorB, StandardFactor, AddFieldSurchargesAsVerticalToWallB, IgnoreFieldSurcargesB, IsRigidWall_CONSTRAINED, OptRecordXML, MyXML, OptUseDistributionApproach, MyB, MySoils, MyWinst, DS.Surcharges(SN), SN, MyST.mElasticLoads, MyScratch, P3)
+                Calculate_StripSurcharge(MyN, MyW, MyST, Windex, DS, TempUserCode, SoilCase1, EchoString, DR_Side, UseStandardFactorB, StandardFactor, AddFieldSurchargesAsVerticalToWallB, IgnoreFieldSurcargesB, IsRigidWall_CONSTRAINED, OptRecordXML, MyXML, OptUseDistributionApproach, MyB, MySoils, MyWinst, MyLocalSurcharge, SN, MyST.mElasticLoads, MyScratch, P3)
 
             End If
 
