@@ -308,7 +308,6 @@ Partial Module MOD_DeepCalculator
                     If OptRecordXML Then
                         MyXML.Add_SimpleText("Surcharge is located on ground surface and equations with wall rigidity are assumed.")
                         MyXML.Add_SimpleEqual("Factor for elastic loads m", "LF.elastic", mElasticLoads, " set to 1")
-                        mElasticLoads = LoadFactorElastic
                     End If
 
 
@@ -321,7 +320,7 @@ Partial Module MOD_DeepCalculator
                         mElasticLoads = LoadFactorElastic
                     End If
                     ' The combined factor is LF × m, e.g. 1.2 × 0.5 = 0.6.
-                    MyXML.Add_TwoParameterMultiply("m", "loads", "LF", vbNullString, "m", "LF.elastic", Math.Round(LoadFactor * mElasticLoads, 3), " (combined load factor for surcharge)")
+                    MyXML.Add_TwoParameterMultiply("m", "loads", "LF", vbNullString, "m", "LF.elastic", Math.Round(LoadFactor * LoadFactorElastic, 3), " (combined load factor for surcharge)")
                 End If
 
                 Dim MaxLoad As Double = 0.0
