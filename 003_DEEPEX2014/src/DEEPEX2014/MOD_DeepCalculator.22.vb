@@ -202,12 +202,12 @@ Partial Module MOD_DeepCalculator
                             For Y1 = MyS.z(0, MyN) + StepSize To MyS.z(1, MyN) Step StepSize
                                 pointB.X = PointC.X
                                 pointB.Y = Y1
-                                TempY2 = Y_Surface(MyN, TempX, MyST, MyWinst, P3, False)
+                                TempY2 = Y_Surface(MyN, PointC.X, MyST, MyWinst, P3, False)
                                 If TempY2 < pointB.Y Then
                                     'the strip is now above ground
                                 Else
                                     TempPointC.X = MyS.Qx(0, MyN) + dSdx * (Y1 - MyS.z(0, MyN))
-                                    TempPointC.Y = MyS.Qz(0, MyN) + dSdZ * (TempX - MyS.z(0, MyN))
+                                    TempPointC.Y = MyS.Qz(0, MyN) + dSdZ * (Y1 - MyS.z(0, MyN))
 
                                     SH_StripLoad = SH_StripLoad + DH_StripLoad(PointA, TempPointC, PointC, pointB, P, v, IsSurface, ySUR - pointB.Y, False, Hwall, 0, DS.ProjectInfo)
 
@@ -388,7 +388,7 @@ Partial Module MOD_DeepCalculator
                             If S(I).WallIndex <= 0 Then
                                 TempX = 1 * resFactor * (SH_StripLoad(S(I), MyN, p, v, IsSurface, ST, MyW, DS, UseRigidityEquations, S(I).CutOffAboveElevation, P3, 0))
                             Else
-                                TempX = 1 * (SH_StripLoad(S(I), MyN, p, v, IsSurface, DS.Staging(S(I).WallIndex).S.Item(MyN), DS.Staging(S(I).WallIndex).MyWall, DS, UseRigidityEquations, S(I).CutOffAboveElevation, P3, 0))
+                                TempX = 1 * resFactor * (SH_StripLoad(S(I), MyN, p, v, IsSurface, DS.Staging(S(I).WallIndex).S.Item(MyN), DS.Staging(S(I).WallIndex).MyWall, DS, UseRigidityEquations, S(I).CutOffAboveElevation, P3, 0))
                             End If
                             temps = temps + TempX * LoadFactor
                         End If
