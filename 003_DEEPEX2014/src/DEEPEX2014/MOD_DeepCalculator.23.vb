@@ -114,7 +114,7 @@ Partial Module MOD_DeepCalculator
                     End If
                     ' The ends of each segment follow the ground profile at this stage, so a
                     ' surface load follows the terrain and not its stored elevations.
-                    For Y = MyS.x(0) + s To MyS.x(1) Step s
+                    For Y = MyS.x(0) + s To MyS.x(1) + s / 2 Step s
                         'start calculation from the second segment
                         Pest1.X = Y - s
                         Pest1.Y = Y_Surface(MyN, Y - s, MyST, MyW, P3, False)
@@ -158,8 +158,8 @@ Partial Module MOD_DeepCalculator
                         End Try
 
                         If ((P.X >= Pest1.X) And P.X <= MyS.x(1)) Then
-                            If (P.Y = (Pest1.Y + iy * LL * (P.X - Pest1.X))) Then
-                                Return i_z_l * (P.X - Pest1.X) + MyS.Qx(0, MyN)
+                            If (P.Y = (Pest1.Y + iy / LL * (P.X - Pest1.X))) Then
+                                Return i_z_l * (P.X - Pest1.X) + MyS.Qz(0, MyN)
                             End If
                         End If
 
@@ -196,6 +196,9 @@ Partial Module MOD_DeepCalculator
                     Else ' Not inclined surcharge; not depending on x
                         ' With both ends at one x the strip is vertical, so the n segments run
                         ' along elevation instead of x.
+                        If iy = 0 Then
+                            Return 0.0
+                        End If
                         s = iy / n
                         Pest1.X = MyS.x(0)
                         Pest1.Y = MyS.z(0, MyN)
@@ -219,13 +222,13 @@ Partial Module MOD_DeepCalculator
                             ' Segments above the ground are skipped. The start point and the
                             ' intensities still move forward, so the next segment starts in the
                             ' right place.
+                            Qest2.X = MyS.Qx(0, MyN) + i * (Yx - MyS.z(0, MyN)) 'Qh
+                            Qest2.Y = MyS.Qz(0, MyN) + i_z_l * (Yx - MyS.z(0, MyN)) 'Qv
                             If HH >= Pest2.Y Then
-                                Qest2.X = MyS.Qx(0, MyN) + i * (Yx - MyS.z(0, MyN)) 'Qh
-                                Qest2.Y = MyS.Qz(0, MyN) + i_z_l * (Yx - MyS.z(0, MyN)) 'Qv
 
                                 qei = qei + DZ_StripLoad(Qest1, Qest2, Pest1, Pest2, P, v, IsSurface)
                             End If
-                            ' Qest2 keeps its last computed values when a segment is skipped.
+                            ' Qest2 is computed for every segment, skipped or not.
                             Pest1 = Pest2 : Qest1 = Qest2
                         Next
                     End If
@@ -277,12 +280,12 @@ Partial Module MOD_DeepCalculator
                 ' When the resultant is nonzero, the reference origin O is moved from P1 along the
                 ' strip by amounts weighted by each end intensity over the resultant. When it is
                 ' zero, the midpoint is used.
-                o.X = P1.X + q1.X / g * h / 2.0 + (q2.X - q1.X) / g * h / 3.0
+                o.X = P1.X + q1.X / g * h * D / 2.0 + (q2.X - q1.X) / g * h * D / 3.0
             End If
             If w = 0.0 Then
                 o.Y = (P1.Y + P2.Y) / 2.0
             Else
-                o.Y = P1.Y + q1.Y / w * m / 2.0 + (q2.Y - q1.Y) / w * m / 3.0
+                o.Y = P1.Y + q1.Y / w * m * D / 2.0 + (q2.Y - q1.Y) / w * m * D / 3.0
             End If
 
             zco = Math.Abs(o.Y - P.Y)
@@ -296,8 +299,9 @@ Partial Module MOD_DeepCalculator
             End If
 
             ' The segment is replaced by a line load of horizontal resultant g and vertical
-            ' resultant w at O. Only the absolute offsets of P from O are passed on.
-            DZ_StripLoad = SZ_LineLoad(g, w, v, zco, xco, IsSurface)
+            ' resultant w at O. Only the absolute offsets of P from O are passed on, and the
+            ' side of P is carried by the sign of g.
+            DZ_StripLoad = SZ_LineLoad(modb * g, w, v, zco, xco, IsSurface)
 
         Catch e As Exception
             DZ_StripLoad = 0.0
@@ -379,7 +383,7 @@ Partial Module MOD_DeepCalculator
                         End If
 
                         kpr = (DS.Surcharges(l).Qx(lk, MyN) - DS.Surcharges(l).Qx(li, MyN)) / (MyW.RES.EL(i) - MyW.RES.EL(j))
-                        If Not MyScratch Is Nothing Then MyScratch.WriteMSG(t & "Pressure slope for load " & k & ": " & "Mq" & k & "= " & kpr & vbNewLine)
+                        If Not MyScratch Is Nothing Then MyScratch.WriteMSG(t & "Pressure slope for load " & l & ": " & "Mq" & l & "= " & kpr & vbNewLine)
                         'Add contribution
                         For k = i To j
                             ' Each element from i to j gets the linearly interpolated factored
@@ -394,9 +398,9 @@ Partial Module MOD_DeepCalculator
                         MyW.QpresJ(j, MyN) = MyW.QpresJ(j, MyN) - DS.Surcharges(l).Qx(lk, MyN) * S
 
                     Else
-                        ' An elevation that cannot be found on this wall stops the whole loop, so
-                        ' later surcharges on this wall are not added for this stage.
-                        Exit For
+                        ' An elevation that cannot be found on this wall skips this surcharge;
+                        ' later surcharges on this wall are still added for this stage.
+                        Continue For
                     End If
                 End If
             End If
