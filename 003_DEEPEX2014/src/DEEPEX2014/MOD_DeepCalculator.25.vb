@@ -87,9 +87,9 @@ Module MOD_DeepCalculator
             Exit Sub
         End If
 
-        ' A span that falls on one node is stretched to the next node so there is an interval to
-        ' load.
-        If i1 = i2 Then i2 = i1 + 1
+        ' A span that falls on one node is stretched to the next node, when there is one, so there
+        ' is an interval to load.
+        If i1 = i2 And i1 < MyW.RES.EL.GetUpperBound(0) Then i2 = i1 + 1
 
         If i1 > i2 Then
             j = i1
