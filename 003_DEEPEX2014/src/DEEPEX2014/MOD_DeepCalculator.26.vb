@@ -1006,7 +1006,7 @@ L7:
                     ASt = vbNewLine & TabL &
                         "Base actions for soil are now multiplied by appropriate factors"
                     ASt &= TabL & vbTab & "m drive.earth = " & AW & vbNewLine
-                    ASt &= TabL & vbTab & "m_Resisting earth= 1/Design approach F_RES = 1/" & tempUserCode.S(0).F_RES & " = " & Math.Round(SoilDivider) & vbNewLine
+                    ASt &= TabL & vbTab & "m_Resisting earth= 1/Design approach F_RES = 1/" & tempUserCode.S(0).F_RES & " = " & Math.Round(SoilDivider, 3) & vbNewLine
                     ASt &= TabL & vbTab & "Note: water pressures are multiplied on the net water load within the beam analysis"
                     If MyScratch IsNot Nothing Then MyScratch.WriteMSG(ASt)
                 End If
@@ -1119,9 +1119,9 @@ skippingsupport:
                                             TabL, True, MyXML, MyFRM, False, MyWinst, MyScratch, P3)
                     If MyWinst.UseRT_Wall Then 'CALCULATE RT WALL
                         For I = Min(MyW.RT_Istem + 1, MyW.Nd) To MyW.Nd
-                            MyW.RES.M(I, MyN) = MyW.RES.M(MyW.RT_Istem, MyN)
-                            MyW.RES.VI(I, MyN) = MyW.RES.VI(MyW.RT_Istem, MyN)
-                            MyW.RES.VJ(I, MyN) = MyW.RES.VI(MyW.RT_Istem, MyN)
+                            MyW.RES.M(I, MyN) = MyW.RES.M(Max(MyW.RT_Istem, 0), MyN)
+                            MyW.RES.VI(I, MyN) = MyW.RES.VI(Max(MyW.RT_Istem, 0), MyN)
+                            MyW.RES.VJ(I, MyN) = MyW.RES.VI(Max(MyW.RT_Istem, 0), MyN)
                         Next
                     End If
                     GoTo Skip1
