@@ -153,7 +153,7 @@ Partial Module MOD_DeepCalculator
                         TestVal = EL(EK)
                         Val2 = Find_VALinBetweenX(TestVal, EL2(L), VALDX(L), EL2(L + 1), VALDX(L + 1))
                         If Math.Abs(Val2) > Math.Abs(Dx(i, EK)) Then
-                            Dx(i, EK) = MyW.dx(EK, i)
+                            Dx(i, EK) = Val2
 
                         End If
 
@@ -345,9 +345,9 @@ Partial Module MOD_DeepCalculator
                             MyXML.Add_TwoParameterMultiply(GREEK_Sigma, "h.eff.R@EL(" & Math.Round(MyW.RES.EL(i), 3) & ")", GREEK_Sigma, "h.eff.unfactored", Math.Round(MyFS_Resist, 3), "", Math.Round(MyW.SpRI(i).R(MyN), 3), MyI.UnitS & " (on left wall side)")
                             EsoilI = MyW.SpRI(i).SoilIndex(MyN)
                         End If
-                        If MyW.SpRJ(i).SoilIndex(MyN) <> EsoilI And Not MyW.SvR(i, MyN) > 0 = 1 Then
+                        If MyW.SpRJ(i).SoilIndex(MyN) <> EsoilI And MyW.SvR(i, MyN) > 0 Then
                             MyXML.Add_TwoParameterMultiply(GREEK_Sigma, "h.eff.R@EL(" & Math.Round(MyW.RES.EL(i), 3) & ")", GREEK_Sigma, "h.eff.unfactored", Math.Round(MyFS_Resist, 3), "", Math.Round(MyW.SpRJ(i).R(MyN), 3), MyI.UnitS & " (on left wall side)")
-                            EsoilI = MyW.SpRI(i).SoilIndex(MyN)
+                            EsoilI = MyW.SpRJ(i).SoilIndex(MyN)
                         End If
 
                     End If
@@ -418,6 +418,7 @@ Partial Module MOD_DeepCalculator
                     Select Case DR_Side
                         Case Is <= 0
                             i = i1
+                            MyW.SpLJ(i).R(MyN) *= MyFs_Drive
                             MyXML.Add_TwoParameterMultiply(GREEK_Sigma, "h.eff.L@EL(" & Math.Round(MyW.RES.EL(i), 3) & ")", GREEK_Sigma, "h.eff", Math.Round(MyFs_Drive, 3), "", Math.Round(MyW.SpLJ(i).R(MyN), 3), MyI.UnitS & " (on left wall side)")
 
                             EsoilJ = MyW.SpLJ(i).SoilIndex(MyN)
@@ -438,6 +439,7 @@ Partial Module MOD_DeepCalculator
                             Next
                         Case 1
                             i = i1
+                            MyW.SpRJ(i).R(MyN) *= MyFs_DriveRight
                             MyXML.Add_TwoParameterMultiply(GREEK_Sigma, "h.eff.R@EL(" & Math.Round(MyW.RES.EL(i), 3) & ")", GREEK_Sigma, "h.eff.unfactored", Math.Round(MyFs_DriveRight, 3), "", Math.Round(MyW.SpRJ(i).R(MyN), 3), MyI.UnitS & " (on left wall side)")
 
                             EsoilI = MyW.SpRI(i).SoilIndex(MyN)
@@ -449,7 +451,7 @@ Partial Module MOD_DeepCalculator
                                         MyXML.Add_TwoParameterMultiply(GREEK_Sigma, "h.eff.R@EL(" & Math.Round(MyW.RES.EL(i), 3) & ")", GREEK_Sigma, "h.eff.unfactored", Math.Round(MyFs_DriveRight, 3), "", Math.Round(MyW.SpRI(i).R(MyN), 3), MyI.UnitS & " (on left wall side)")
                                         EsoilI = MyW.SpRI(i).SoilIndex(MyN)
                                     End If
-                                    If MyW.SpRJ(i).SoilIndex(MyN) <> EsoilI And Not MyW.SvR(i, MyN) > 0 = 1 Then
+                                    If MyW.SpRJ(i).SoilIndex(MyN) <> EsoilI And MyW.SvR(i, MyN) > 0 Then
                                         MyXML.Add_TwoParameterMultiply(GREEK_Sigma, "h.eff.R@EL(" & Math.Round(MyW.RES.EL(i), 3) & ")", GREEK_Sigma, "h.eff.unfactored", Math.Round(MyFs_DriveRight, 3), "", Math.Round(MyW.SpRJ(i).R(MyN), 3), MyI.UnitS & " (on left wall side)")
                                         EsoilI = MyW.SpRI(i).SoilIndex(MyN)
                                     End If
