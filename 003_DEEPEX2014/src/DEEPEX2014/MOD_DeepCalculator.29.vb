@@ -66,7 +66,7 @@ Partial Module MOD_DeepCalculator
         RemoveNoise(EL, DELTAR, 3)
         RemoveNoise(EL, DELTAR, 3)
 
-        For i As Integer = 1 To MyL
+        For i As Integer = 0 To MyL
             If DELTAR(i) <> DELTAL(i) Then
                 DELTAR(i) = 0.5 * (DELTAR(i) + DELTAL(i))
                 DELTAL(i) = DELTAR(i)
@@ -252,7 +252,7 @@ Partial Module MOD_DeepCalculator
                                             If Left > 0 Or Right < 0 Then
                                                 DrivingSide = -1
                                                 Exit Function
-                                            ElseIf Left < 0 Or Right > 1 Then
+                                            ElseIf Left < 0 Or Right > 0 Then
                                                 DrivingSide = 1
                                                 Exit Function
                                             End If
@@ -269,6 +269,7 @@ Partial Module MOD_DeepCalculator
                                     End If
                                 Next j
                             ElseIf Windex = 1 And MyN < DS.GetNumberOfStages() Then
+                                j = MyN + 1
                                 i = DS.Staging(1).S(j).SurfaceL.GetUpperBound(0)
                                 If DS.Staging(1).S(j).SurfaceL(i).Y > DS.Staging(1).S(j).SurfaceR(0).Y Then
                                     DrivingSide = -1
