@@ -268,6 +268,8 @@ Partial Module MOD_DeepCalculator
         i = 0
         LastSoilIndxL = MyW.SpLI(i).SoilIndex(MyN)
         LastSoilIndxR = MyW.SpRI(i).SoilIndex(MyN)
+        LsurfIndx = LastSoilIndxL
+        RsurfIndx = LastSoilIndxR
         For i = 0 To MyW.Nd()
             ' Effective stress is total stress minus water pressure. WpresL and WpresR must
             ' already hold this stage's water pressures, since they are only read here.
@@ -455,6 +457,7 @@ Partial Module MOD_DeepCalculator
         Dim LastSoilIndxL As Integer      'to track a new layer
         i = 0
         LastSoilIndxL = MyW.SpLI(i).SoilIndex(MyN)
+        LsurfIndx = LastSoilIndxL
         For i = 0 To MyW.Nd()
             MyW.SvL(i, MyN) = MyW.SvTL(i, MyN) - MyW.WpresL(i, MyN)
             'the stress on the left at this point
