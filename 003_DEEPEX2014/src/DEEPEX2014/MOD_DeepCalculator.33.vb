@@ -319,10 +319,12 @@ Partial Module MOD_DeepCalculator
          ThreeSlopeEnvelope.P(0) = Active_DepthBelowExc
          ThreeSlopeEnvelope.Y(1) = MyW.RES.EL(nWall)
          ThreeSlopeEnvelope.P(1) = ThreeSlopeEnvelope.P(0) + (Active_atwall - MyW.RES.EL(nWall)) * ST.Drive_ActiveSlopeSettingsBelowGrade.ActiveSlopeBelowGWT
-         MyXML.Add_SimpleText("Water table is at or above starting active pressure elevation.")
-         MyXML.Add_SimpleEqual("EL", "bottom", Math.Round(MyW.RES.EL(nWall), 3), DS.ProjectInfo.UnitL)
-         MyXML.Add_TwoParameterSubtract("d", "2", "EL", "o", "EL", "bottom", Math.Round(Active_atwall - MyW.RES.EL(nWall), 3), DS.ProjectInfo.UnitL)
-         MyXML.Add_ThreeParameterMerge("P", "aw.El(" & Math.Round(MyW.RES.EL(nWall), 3) & ")", "P", "ao", "", "+", "", "d", "2", "", "", "m", "a2", "", "", Math.Round(ThreeSlopeEnvelope.P(1), 4), DS.ProjectInfo.UnitS & ", active pressure at bottom El.")
+         If OptRecordXML = True Then
+            MyXML.Add_SimpleText("Water table is at or above starting active pressure elevation.")
+            MyXML.Add_SimpleEqual("EL", "bottom", Math.Round(MyW.RES.EL(nWall), 3), DS.ProjectInfo.UnitL)
+            MyXML.Add_TwoParameterSubtract("d", "2", "EL", "o", "EL", "bottom", Math.Round(Active_atwall - MyW.RES.EL(nWall), 3), DS.ProjectInfo.UnitL)
+            MyXML.Add_ThreeParameterMerge("P", "aw.El(" & Math.Round(MyW.RES.EL(nWall), 3) & ")", "P", "ao", "", "+", "", "d", "2", "", "", "m", "a2", "", "", Math.Round(ThreeSlopeEnvelope.P(1), 4), DS.ProjectInfo.UnitS & ", active pressure at bottom El.")
+         End If
 
       Else     'water is below bottom
          ThreeSlopeEnvelope.Y = New Double(1) {} : ThreeSlopeEnvelope.P = New Double(1) {}
@@ -332,11 +334,13 @@ Partial Module MOD_DeepCalculator
          ThreeSlopeEnvelope.P(0) = Active_DepthBelowExc
          ThreeSlopeEnvelope.Y(1) = MyW.RES.EL(nWall)
          ThreeSlopeEnvelope.P(1) = ThreeSlopeEnvelope.P(0) + (Active_atwall - MyW.RES.EL(nWall)) * ST.Drive_ActiveSlopeSettingsBelowGrade.ActiveSlope
-         MyXML.Add_SimpleText("Water table is at or below bottom elevation.")
-         MyXML.Add_SimpleEqual("EL", "bottom", Math.Round(MyW.RES.EL(nWall), 3), DS.ProjectInfo.UnitL)
+         If OptRecordXML = True Then
+            MyXML.Add_SimpleText("Water table is at or below bottom elevation.")
+            MyXML.Add_SimpleEqual("EL", "bottom", Math.Round(MyW.RES.EL(nWall), 3), DS.ProjectInfo.UnitL)
 
-         MyXML.Add_TwoParameterSubtract("d", "1", "EL", "o", "EL", "bottom", Math.Round(Active_atwall - MyW.RES.EL(nWall), 3), DS.ProjectInfo.UnitL)
-         MyXML.Add_ThreeParameterMerge("P", "aw.El(" & Math.Round(GWT_atWall, 3) & ")", "P", "ao", "", "+", "", "d", "1", "", "", "m", "1", "", "", Math.Round(ThreeSlopeEnvelope.P(1), 4), DS.ProjectInfo.UnitS & ", active pressure at bottom El.")
+            MyXML.Add_TwoParameterSubtract("d", "1", "EL", "o", "EL", "bottom", Math.Round(Active_atwall - MyW.RES.EL(nWall), 3), DS.ProjectInfo.UnitL)
+            MyXML.Add_ThreeParameterMerge("P", "aw.El(" & Math.Round(GWT_atWall, 3) & ")", "P", "ao", "", "+", "", "d", "1", "", "", "m", "1", "", "", Math.Round(ThreeSlopeEnvelope.P(1), 4), DS.ProjectInfo.UnitS & ", active pressure at bottom El.")
+         End If
 
       End If
       iStartActive = MyW.RES.iExc(MyN)
