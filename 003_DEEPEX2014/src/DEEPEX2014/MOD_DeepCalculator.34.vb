@@ -173,15 +173,15 @@ Module MOD_DeepCalculator
                                     MyW.SpLJ(I).R(MyN) = Max(MyW.SpLJ(I).R(MyN), MySoils(MyB.MyLayers(LndxC).LayerIndx).MinSh)
                                     ShT = MyW.SvL(I, MyN) * MySoils(MyB.MyLayers(LndxC).LayerIndx).MinK
                                     MyW.SpLJ(I).R(MyN) = Max(MyW.SpLJ(I).R(MyN), ShT)
-                                    If LastSoil <> MyW.SpLJ(I).SoilIndex(MyN) Then
-                                        TempECHO = TempECHO & MySpaceS & vbTab & "* Minimum Pressure for Clays: min sh' = " & Math.Round(MySoils(MyW.SpLJ(I).SoilIndex(MyN)).MinSh, 3) & MyI.UnitS & vbNewLine
-                                        TempECHO = TempECHO & MySpaceS & vbTab & "* Minimum ka for Clays: ka = " & Math.Round(MySoils(MyW.SpLJ(I).SoilIndex(MyN)).MinK, 3) & vbNewLine
-                                        LastSoil = MyW.SpLJ(I).SoilIndex(MyN)
-                                        MyXML.Add_SimpleText("Minimum pressures for clays at El. " & Math.Round(MyW.RES.EL(I), 3) & MyI.UnitL & ", soil type: " & MySoils(MyW.SpLJ(I).SoilIndex(MyN)).Name)
-                                        MyXML.Add_SimpleEqual("Minimum lateral pressure " & GREEK_Sigma, "min", Math.Round(MySoils(MyW.SpLJ(I).SoilIndex(MyN)).MinSh, 3), MyI.UnitS)
-                                        MyXML.Add_SimpleEqual("Minimum lateral pressure K", "a.min", Math.Round(MySoils(MyW.SpLJ(I).SoilIndex(MyN)).MinK, 3), " ")
-                                        MyXML.Add_TwoParameterMultiply("Thus from Ka.min " & GREEK_Sigma, "h.min", "K", "h.min", GREEK_Sigma, "v.eff", ShT, MyI.UnitS, Math.Round(MySoils(MyW.SpLJ(I).SoilIndex(MyN)).MinK, 3), Math.Round(MyW.SvL(I, MyN), 3) & MyI.UnitS)
-                                        If MyW.SpLJ(I).R(MyN) = ShT Or MyW.SpLJ(I).R(MyN) = MySoils(MyW.SpLJ(I).SoilIndex(MyN)).MinSh Then
+                                    If LastSoil <> MyB.MyLayers(LndxC).LayerIndx Then
+                                        TempECHO = TempECHO & MySpaceS & vbTab & "* Minimum Pressure for Clays: min sh' = " & Math.Round(MySoils(MyB.MyLayers(LndxC).LayerIndx).MinSh, 3) & MyI.UnitS & vbNewLine
+                                        TempECHO = TempECHO & MySpaceS & vbTab & "* Minimum ka for Clays: ka = " & Math.Round(MySoils(MyB.MyLayers(LndxC).LayerIndx).MinK, 3) & vbNewLine
+                                        LastSoil = MyB.MyLayers(LndxC).LayerIndx
+                                        MyXML.Add_SimpleText("Minimum pressures for clays at El. " & Math.Round(MyW.RES.EL(I), 3) & MyI.UnitL & ", soil type: " & MySoils(MyB.MyLayers(LndxC).LayerIndx).Name)
+                                        MyXML.Add_SimpleEqual("Minimum lateral pressure " & GREEK_Sigma, "min", Math.Round(MySoils(MyB.MyLayers(LndxC).LayerIndx).MinSh, 3), MyI.UnitS)
+                                        MyXML.Add_SimpleEqual("Minimum lateral pressure K", "a.min", Math.Round(MySoils(MyB.MyLayers(LndxC).LayerIndx).MinK, 3), " ")
+                                        MyXML.Add_TwoParameterMultiply("Thus from Ka.min " & GREEK_Sigma, "h.min", "K", "h.min", GREEK_Sigma, "v.eff", ShT, MyI.UnitS, Math.Round(MySoils(MyB.MyLayers(LndxC).LayerIndx).MinK, 3), Math.Round(MyW.SvL(I, MyN), 3) & MyI.UnitS)
+                                        If MyW.SpLJ(I).R(MyN) = ShT Or MyW.SpLJ(I).R(MyN) = MySoils(MyB.MyLayers(LndxC).LayerIndx).MinSh Then
                                             MyXML.Add_SimpleEqual("Minimum lateral pressure controls " & GREEK_Sigma, "h", Math.Round(MyW.SpLJ(I).R(MyN), 3), MyI.UnitS)
                                         Else
                                             MyXML.Add_SimpleEqual("Minimum lateral pressure does not control " & GREEK_Sigma, "h", Math.Round(MyW.SpLJ(I).R(MyN), 3), MyI.UnitS)
@@ -307,15 +307,15 @@ Module MOD_DeepCalculator
                                     MyW.SpRJ(I).R(MyN) = Max(MyW.SpRJ(I).R(MyN), MySoils(MyB.MyLayers(LndxC).LayerIndx).MinSh)
                                     ShT = MyW.SvR(I, MyN) * MySoils(MyB.MyLayers(LndxC).LayerIndx).MinK
                                     MyW.SpRJ(I).R(MyN) = Max(MyW.SpRJ(I).R(MyN), ShT)
-                                    If LastSoil <> MyW.SpRJ(I).SoilIndex(MyN) Then
-                                        TempECHO = TempECHO & MySpaceS & vbTab & "* Minimum Pressure for Clays: min sh' = " & Math.Round(MySoils(MyW.SpRJ(I).SoilIndex(MyN)).MinSh, 3) & MyI.UnitS & vbNewLine
-                                        TempECHO = TempECHO & MySpaceS & vbTab & "* Minimum ka for Clays: ka = " & Math.Round(MySoils(MyW.SpRJ(I).SoilIndex(MyN)).MinK, 3) & vbNewLine
-                                        LastSoil = MyW.SpRJ(I).SoilIndex(MyN)
-                                        MyXML.Add_SimpleText("Minimum pressures for clays at El. " & Math.Round(MyW.RES.EL(I), 3) & MyI.UnitL & ", soil type: " & MySoils(MyW.SpRJ(I).SoilIndex(MyN)).Name)
-                                        MyXML.Add_SimpleEqual("Minimum lateral pressure " & GREEK_Sigma, "min", Math.Round(MySoils(MyW.SpRJ(I).SoilIndex(MyN)).MinSh, 3), MyI.UnitS)
-                                        MyXML.Add_SimpleEqual("Minimum lateral pressure K", "a.min", Math.Round(MySoils(MyW.SpRJ(I).SoilIndex(MyN)).MinK, 3), " ")
-                                        MyXML.Add_TwoParameterMultiply("Thus from Ka.min " & GREEK_Sigma, "h.min", "K", "h.min", GREEK_Sigma, "v.eff", ShT, MyI.UnitS, Math.Round(MySoils(MyW.SpRJ(I).SoilIndex(MyN)).MinK, 3), Math.Round(MyW.SvR(I, MyN), 3) & MyI.UnitS)
-                                        If MyW.SpRJ(I).R(MyN) = ShT Or MyW.SpRJ(I).R(MyN) = MySoils(MyW.SpRJ(I).SoilIndex(MyN)).MinSh Then
+                                    If LastSoil <> MyB.MyLayers(LndxC).LayerIndx Then
+                                        TempECHO = TempECHO & MySpaceS & vbTab & "* Minimum Pressure for Clays: min sh' = " & Math.Round(MySoils(MyB.MyLayers(LndxC).LayerIndx).MinSh, 3) & MyI.UnitS & vbNewLine
+                                        TempECHO = TempECHO & MySpaceS & vbTab & "* Minimum ka for Clays: ka = " & Math.Round(MySoils(MyB.MyLayers(LndxC).LayerIndx).MinK, 3) & vbNewLine
+                                        LastSoil = MyB.MyLayers(LndxC).LayerIndx
+                                        MyXML.Add_SimpleText("Minimum pressures for clays at El. " & Math.Round(MyW.RES.EL(I), 3) & MyI.UnitL & ", soil type: " & MySoils(MyB.MyLayers(LndxC).LayerIndx).Name)
+                                        MyXML.Add_SimpleEqual("Minimum lateral pressure " & GREEK_Sigma, "min", Math.Round(MySoils(MyB.MyLayers(LndxC).LayerIndx).MinSh, 3), MyI.UnitS)
+                                        MyXML.Add_SimpleEqual("Minimum lateral pressure K", "a.min", Math.Round(MySoils(MyB.MyLayers(LndxC).LayerIndx).MinK, 3), " ")
+                                        MyXML.Add_TwoParameterMultiply("Thus from Ka.min " & GREEK_Sigma, "h.min", "K", "h.min", GREEK_Sigma, "v.eff", ShT, MyI.UnitS, Math.Round(MySoils(MyB.MyLayers(LndxC).LayerIndx).MinK, 3), Math.Round(MyW.SvR(I, MyN), 3) & MyI.UnitS)
+                                        If MyW.SpRJ(I).R(MyN) = ShT Or MyW.SpRJ(I).R(MyN) = MySoils(MyB.MyLayers(LndxC).LayerIndx).MinSh Then
                                             MyXML.Add_SimpleEqual("Minimum lateral pressure controls " & GREEK_Sigma, "h", Math.Round(MyW.SpRJ(I).R(MyN), 3), MyI.UnitS)
                                         Else
                                             MyXML.Add_SimpleEqual("Minimum lateral pressure does not control " & GREEK_Sigma, "h", Math.Round(MyW.SpRJ(I).R(MyN), 3), MyI.UnitS)
