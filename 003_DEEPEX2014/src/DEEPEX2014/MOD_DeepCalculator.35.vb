@@ -57,7 +57,7 @@ Partial Module MOD_DeepCalculator
                             .Add_SimpleEqual("K", "p.h.Rankine", Round(Kp_Rankine, 3), " ")
                             ' Called only to write its steps to the report. Its return value is
                             ' not used.
-                            MODsoils.Lancellota_Kp(PSI, 0, 0, True, True, 0, 0, MyXML)
+                            MODsoils.Lancellota_Kp(PSI, 0, DLTA, True, True, Ax, Ay, MyXML)
                             If MyWinst.WallIsInclined Then .Add_SimpleText("Kp adjusted for beta wall " & Round(WA * 180 / PI, 3) & "deg")
                         End With
                     End If
