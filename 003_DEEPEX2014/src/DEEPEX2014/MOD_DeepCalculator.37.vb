@@ -56,7 +56,7 @@ Partial Module MOD_DeepCalculator
             If tempUserCode.S(0).F_EQ <> 1 Then
                 MyXML.Add_TwoParameterMultiply("Vertical acceleration " & Mod_Math.GREEK_ALPHA, "y", Math.Round(-MyST.EQ_ay, 3), "", Math.Round(tempUserCode.S(0).F_EQ, 3), "", Math.Round(Ay, 3),
                 "g, + downwards.")
-                MyXML.Add_TwoParameterMultiply("Horizontal acceleration " & Mod_Math.GREEK_ALPHA, "x", Math.Round(MyST.EQ_ax, 3), "", Math.Round(tempUserCode.S(0).F_EQ, 3), "", Math.Round(Ax, 3), "g, + rightwards.")
+                MyXML.Add_TwoParameterMultiply("Horizontal acceleration " & Mod_Math.GREEK_ALPHA, "x", Math.Round(-MyST.EQ_ax * DR_Side, 3), "", Math.Round(tempUserCode.S(0).F_EQ, 3), "", Math.Round(Ax, 3), "g, + rightwards.")
             Else
                 MyXML.Add_SimpleEqual("Vertical acceleration " & Mod_Math.GREEK_ALPHA, "y", Math.Round(Ay, 3), "g, + downwards.")
                 MyXML.Add_SimpleEqual("Horizontal acceleration " & Mod_Math.GREEK_ALPHA, "x", Math.Round(Ax, 3), "g, + rightwards.")
@@ -249,6 +249,8 @@ Partial Module MOD_DeepCalculator
                         Dim MyDM7_DM7_Calcs As New MOD_DM7_Calcs.DM72_Calculations
                         KP = MyDM7_DM7_Calcs.Adjust_Kp_InclinedWall(KP, SP.Fr(MyN), B, True)
                     End If
+                Case 6
+                    KP = MODsoils.Coulomb_Kp_DAS(SP.Fr(MyN), ALPHArad, B, DFR, True, GetToHorizontal, Ax, Ay)
 
             End Select
         Else
