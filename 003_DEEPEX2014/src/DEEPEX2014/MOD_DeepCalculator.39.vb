@@ -85,7 +85,7 @@ Partial Module MOD_DeepCalculator
                 MyXML.Add_SimpleText("Water table is at or below bottom elevation.")
                 MyXML.Add_SimpleEqual("EL", "bottom", Math.Round(MyW.RES.EL(UB), 3), DS.ProjectInfo.UnitL)
                 MyXML.Add_TwoParameterSubtract("d", "1", "EL", "o", "EL", "bottom", Math.Round(EL_PressureStart - MyW.RES.EL(UB), 3), DS.ProjectInfo.UnitL)
-                MyXML.Add_ThreeParameterMerge("P", "w.El(" & Math.Round(EL_WT, 3) & ")", "P", "o", "", "+", "", "d", "1", "", "", "m", "1", "", "", Math.Round(PS.P(1), 4), DS.ProjectInfo.UnitS & ", passive pressure at bottom El.")
+                MyXML.Add_ThreeParameterMerge("P", "w.El(" & Math.Round(MyW.RES.EL(UB), 3) & ")", "P", "o", "", "+", "", "d", "1", "", "", "m", "1", "", "", Math.Round(PS.P(1), 4), DS.ProjectInfo.UnitS & ", passive pressure at bottom El.")
             End If
         End If
         UB = PS.Y.GetUpperBound(0)
@@ -409,11 +409,11 @@ Partial Module MOD_DeepCalculator
                         TempS = SoilAt_XYZ(MyN, MyW.RES.x, MyW.RES.EL(i), ST, tempMB1, Winst, MySoils, tempUserCode, False, DS, False, False, False, P3.Slabs, P3, 0)
                         If TempS.SoilType = 1 Then 'SOIL IS A CLAY
                             If ST.UndrainedAnalysis = 1 Then ' IGNORES UNDRAINED CLAYS 
-                                MyW.SpRI(i).R(MyN) = 0
-                                MyW.SpRJ(i).R(MyN) = 0
+                                MyW.SpLI(i).R(MyN) = 0
+                                MyW.SpLJ(i).R(MyN) = 0
                             ElseIf (TempS.IsUndrained And ST.UndrainedAnalysis = 2) Then 'ONLY MODIFIES PROPERTIES FOR WEAK CLAYS THAT ARE SPECIFIED AS WEAK NOT THE WEAK STRESSES
-                                MyW.SpRI(i).R(MyN) = 0
-                                MyW.SpRJ(i).R(MyN) = 0
+                                MyW.SpLI(i).R(MyN) = 0
+                                MyW.SpLJ(i).R(MyN) = 0
                             End If
 
                         End If
