@@ -208,7 +208,7 @@ Partial Module MOD_DeepCalculator
             X1 = MyW.RES.x - Xe + dXe / 2
             For i = 0 To MyW.Nd
                 Ye = Math.Abs(MyW.RES.EL(i) - Y_Surface(MyN, X1, MyST, Winst, P3, False))
-                RR2 = Math.Pow(Ye, 2) + Math.Pow(Xe, 2)
+                RR2 = Math.Pow(Ye, 2) + Math.Pow(X1, 2)
                 If RR2 > 0 And Seq <> 0 Then
                     RES = Seq * Ye / (2 * Math.PI * (1 - Poisson) * RR2) * ((3 - 2 * Poisson) / 2 - Math.Pow(X1, 2) / RR2)
                 Else
@@ -237,7 +237,7 @@ Partial Module MOD_DeepCalculator
             X1 = Xe - MyST.SurfaceR(0).X + dXe / 2
             For i = 0 To MyW.Nd
                 Ye = Math.Abs(MyW.RES.EL(i) - Y_Surface(MyN, X1, MyST, Winst, P3, False))
-                RR2 = Math.Pow(Ye, 2) + Math.Pow(Xe, 2)
+                RR2 = Math.Pow(Ye, 2) + Math.Pow(X1, 2)
                 If RR2 > 0 And Seq <> 0 Then
                     RES = Seq * Ye / (2 * Math.PI * (1 - Poisson) * RR2) * ((3 - 2 * Poisson) / 2 - Math.Pow(X1, 2) / RR2)
                 Else
@@ -312,12 +312,12 @@ Partial Module MOD_DeepCalculator
 
         If Ysurf <= YEnd Then
 
-            If i > j Then
+            If j > i Then
                 YL = YEnd
 
 
                 For k = i To j - 1
-                    GY = -(YL - MyB.MyLayers(k + 1).EL) * MySoils(MyB.MyLayers(k).LayerIndx).gt
+                    GY -= (YL - MyB.MyLayers(k + 1).EL) * MySoils(MyB.MyLayers(k).LayerIndx).gt
                     YL = MyB.MyLayers(k + 1).EL
                 Next k
                 GY -= (YL - Ysurf) * MySoils(MyB.MyLayers(k).LayerIndx).gt
@@ -332,8 +332,8 @@ Partial Module MOD_DeepCalculator
             If i > j Then
                 YL = Ysurf
 
-                For k = i To j - 1
-                    GY = (YL - MyB.MyLayers(k + 1).EL) * MySoils(MyB.MyLayers(k).LayerIndx).gt
+                For k = j To i - 1
+                    GY += (YL - MyB.MyLayers(k + 1).EL) * MySoils(MyB.MyLayers(k).LayerIndx).gt
                     YL = MyB.MyLayers(k + 1).EL
                 Next k
 
@@ -371,7 +371,7 @@ Partial Module MOD_DeepCalculator
                         End If
                         ' A vertical step exactly at X returns the higher of its two ends.
                         If MyST.SurfaceL(i).X = MyST.SurfaceL(i + 1).X And MyST.SurfaceL(i).X = X Then
-                            If MyST.SurfaceL(i).Y <> MyST.SurfaceL(i + 1).X Then
+                            If MyST.SurfaceL(i).Y <> MyST.SurfaceL(i + 1).Y Then
                                 Y_Surface = Math.Max(MyST.SurfaceL(i).Y, MyST.SurfaceL(i + 1).Y)
                                 Exit Function
                             End If
@@ -391,7 +391,7 @@ Partial Module MOD_DeepCalculator
                             Exit Function
                         End If
                         If MyST.SurfaceR(i).X = MyST.SurfaceR(i + 1).X And MyST.SurfaceR(i).X = X Then
-                            If MyST.SurfaceR(i).Y <> MyST.SurfaceR(i + 1).X Then
+                            If MyST.SurfaceR(i).Y <> MyST.SurfaceR(i + 1).Y Then
                                 Y_Surface = Math.Max(MyST.SurfaceR(i).Y, MyST.SurfaceR(i + 1).Y)
                                 Exit Function
                             End If
@@ -435,7 +435,7 @@ Partial Module MOD_DeepCalculator
                                 Exit Function
                             End If
                             If MyST.SurfaceL(i).X = MyST.SurfaceL(i + 1).X And MyST.SurfaceL(i).X = X Then
-                                If MyST.SurfaceL(i).Y <> MyST.SurfaceL(i + 1).X Then
+                                If MyST.SurfaceL(i).Y <> MyST.SurfaceL(i + 1).Y Then
                                     Y_Surface = Math.Max(MyST.SurfaceL(i).Y, MyST.SurfaceL(i + 1).Y)
                                     Exit Function
                                 End If
@@ -457,7 +457,7 @@ Partial Module MOD_DeepCalculator
                                 Exit Function
                             End If
                             If MyST.SurfaceR(i).X = MyST.SurfaceR(i + 1).X And MyST.SurfaceR(i).X = X Then
-                                If MyST.SurfaceR(i).Y <> MyST.SurfaceR(i + 1).X Then
+                                If MyST.SurfaceR(i).Y <> MyST.SurfaceR(i + 1).Y Then
                                     Y_Surface = Math.Max(MyST.SurfaceR(i).Y, MyST.SurfaceR(i + 1).Y)
                                     Exit Function
                                 End If
