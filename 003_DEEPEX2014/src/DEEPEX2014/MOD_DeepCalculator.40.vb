@@ -121,14 +121,16 @@ Partial Module MOD_DeepCalculator
                 Drive_TwoStepUser(MyN, DR_Side, MyW, MyST, MyGWTY, MyEmbed, MyMSG, theInd, MyXML, P3.GeneralInfo)
 
             Case MDrive.FHWA_PRESSURES
-                ' An exception from this method is discarded, leaving whatever pressures were
-                ' already placed, and the below-subgrade step still runs. The same holds for the
-                ' other Try blocks in this Select.
+                ' An exception from this method is reported to the scratch output and the results
+                ' text, leaving whatever pressures were already placed, and the below-subgrade step
+                ' still runs. The same holds for the other Try blocks in this Select.
                 Try
                     FHWA_PRESSURES(MyN, DS, DS.ProjectInfo, MyW, MyST, MyGWTY, DS.Supports, MyB, MySoils,
                                    tempUserCode, Windex, SkipKaCalcs, UseCustomLineMode, MyXML, go_GoRankineOnly, FHWA_sAng,
                                    DR_Side, MyWinst, MyScratch, P3)
                 Catch EX As Exception
+                    If MyScratch IsNot Nothing Then MyScratch.WriteMSG(theInd & "* FHWA pressure calculation failed for stage " & CStr(MyN) & ": " & EX.Message)
+                    MyXML.Add_SimpleText("FHWA pressure calculation failed: " & EX.Message & " Driving pressures for this stage may be incomplete.")
 
                 End Try
 
@@ -138,6 +140,8 @@ Partial Module MOD_DeepCalculator
                                    tempUserCode, Windex, SkipKaCalcs, UseCustomLineMode, MyXML, go_GoRankineOnly, FHWA_sAng,
                                    DR_Side, MyWinst, MyScratch, P3)
                 Catch EX As Exception
+                    If MyScratch IsNot Nothing Then MyScratch.WriteMSG(theInd & "* AASHTO temporary works pressure calculation failed for stage " & CStr(MyN) & ": " & EX.Message)
+                    MyXML.Add_SimpleText("AASHTO temporary works pressure calculation failed: " & EX.Message & " Driving pressures for this stage may be incomplete.")
 
                 End Try
 
@@ -147,6 +151,8 @@ Partial Module MOD_DeepCalculator
                                    tempUserCode, Windex, SkipKaCalcs, UseCustomLineMode, MyXML, go_GoRankineOnly, FHWA_sAng,
                                    MyWinst, MyScratch, P3)
                 Catch EX As Exception
+                    If MyScratch IsNot Nothing Then MyScratch.WriteMSG(theInd & "* Adaptive apparent pressure calculation failed for stage " & CStr(MyN) & ": " & EX.Message)
+                    MyXML.Add_SimpleText("Adaptive apparent pressure calculation failed: " & EX.Message & " Driving pressures for this stage may be incomplete.")
 
                 End Try
 
@@ -192,6 +198,8 @@ Partial Module MOD_DeepCalculator
                                DS, MyST, theMsg, go_GoRankineOnly, FHWA_sAng, MyXML, MySoils,
                                MyWinst, P3.Soils, P3)
                 Catch ex As Exception
+                    If MyScratch IsNot Nothing Then MyScratch.WriteMSG(theInd & "* EAB pressure calculation failed for stage " & CStr(MyN) & ": " & ex.Message)
+                    MyXML.Add_SimpleText("EAB pressure calculation failed: " & ex.Message & " Driving pressures for this stage may be incomplete.")
 
                 End Try
 
