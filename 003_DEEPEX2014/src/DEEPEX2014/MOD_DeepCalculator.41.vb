@@ -139,7 +139,7 @@ Partial Module MOD_DeepCalculator
                 MySyntaxTotal = syntax & "FHWA Trapezoidal earth pressure distribution for one support is applied." & vbCrLf
                 MySyntaxTotal &= syntax & "Support elevation ELsp1: " & sv_ExcTot & vbCrLf
                 MyXML.Add_SimpleText("FHWA Trapezoidal earth pressure distribution for one supports is applied.")
-                MyXML.Add_SimpleEqual("Support elevation EL", "sp1", Math.Round(sv_ExcTot, 3), DS.ProjectInfo.UnitS)
+                MyXML.Add_SimpleEqual("Support elevation EL", "sp1", Math.Round(sv_ExcTot, 3), DS.ProjectInfo.UnitL)
             Case Else
                 MyXML.Add_SimpleText("FHWA Trapezoidal earth pressure distribution is assumed by user.")
                 MyXML.Add_SimpleText("FHWA approach though is not applicable because no support is active above excavation level.")
@@ -482,7 +482,7 @@ Partial Module MOD_DeepCalculator
                             MySyntaxTotal &= syntax & "    Total horizontal load= 0.875 x kA1 x sveBOT x  H= " & Math.Round(FhTotal, 3) & vbCrLf
 
                             MyXML.Add_SimpleText("Calculate total thrust from Peck soft clay diagram trapezoid, 0.875 is equal to 0.5 (H + 0.75H)")
-                            MyXML.Add_TwoParameterMultiply("Total horizontal soil load F", "h.total", "0.875 H K", "a", Mod_Math.GREEK_Sigma, "v.total", Math.Round(FhTotal, MyI.RoundF + 1), MyI.UnitF)
+                            MyXML.Add_TwoParameterMultiply("Total horizontal soil load F", "h.total", "0.875 H K", "a", Mod_Math.GREEK_Sigma, "ve.Bot", Math.Round(FhTotal, MyI.RoundF + 1), MyI.UnitF)
 
                             If ST.FHWA_UseWaterThrustInTrapezoid Then
                                 MyXML.Add_SimpleText("Water thrust to trapezoidal force redistribution per user selection.")
@@ -564,7 +564,7 @@ Partial Module MOD_DeepCalculator
 
                             MyXML.Add_SimpleText("Calculate total thrust from Peck soft clay diagram trapezoid, 0.875 is equal to 0.5 (H + 0.75H)")
 
-                            MyXML.Add_TwoParameterMultiply("Total horizontal soil load F", "h.total", "0.875 H K", "a", Mod_Math.GREEK_Sigma, "v.total", Math.Round(FhTotal, MyI.RoundF + 1), MyI.UnitF)
+                            MyXML.Add_TwoParameterMultiply("Total horizontal soil load F", "h.total", "0.875 H K", "a", Mod_Math.GREEK_Sigma, "ve.Bot", Math.Round(FhTotal, MyI.RoundF + 1), MyI.UnitF)
 
 
                             If ST.FHWA_UseWaterThrustInTrapezoid Then
@@ -720,7 +720,7 @@ Partial Module MOD_DeepCalculator
                         If spCount = 0 Then
                             HP_BotTC = HP_BotT
                             BotTriangleHeight = 2 * (ExcavationLevel - TopHeight) / 3
-                            MyXML.Add_SimpleEqual("Bottom triangular portion percentage H", "tr.bot", "0.666 (H-h1)= " & Math.Round(HP_BotTC * ExcavationLevel), DS.ProjectInfo.UnitL)
+                            MyXML.Add_SimpleEqual("Bottom triangular portion percentage H", "tr.bot", "0.666 (H-h1)= " & Math.Round(HP_BotTC / 100 * ExcavationLevel), DS.ProjectInfo.UnitL)
 
                         Else
                             MyXML.Add_SimpleEqual("Bottom triangular portion percentage H", "tr.bot", "0.666 (H-h1)= " & Math.Round(HP_BotT / 150 * ExcavationLevel), DS.ProjectInfo.UnitL)
