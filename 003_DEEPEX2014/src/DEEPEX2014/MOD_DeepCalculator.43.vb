@@ -200,7 +200,7 @@ L0:
         If MyI.UnitSystem > 1 Then
             UnitSE = 1
             ' 0.3048 converts the per-foot length contained in the coefficient.
-            uScaler = DetermineUnitConvertorStress(UnitSE, MyI.UnitSystem) * 0.3048
+            uScaler = DetermineUnitConvertorStress(UnitSE, MyI.UnitSystem) / 0.3048
             mAPP = mAPP * uScaler
         End If
         If ST.Drive_KaTrap_UseHdefinition = False Then
