@@ -243,6 +243,7 @@ Partial Module MOD_DeepCalculator
                 Try
                     ' Available embedment over required embedment. For example, (10.0 - 2.0) / 3.5
                     ' = 2.286.
+                    If FreeEarthEmbedment = 0.0 Then Throw New DivideByZeroException()
                     ToeFs = (MyW.RES.EL(MyW.RES.iExc(MyN)) - MyW.RES.EL(MyW.Nd)) / FreeEarthEmbedment
                     If OptRecordXML Then
                         Call MyXML.Add_SimpleEqual("L", "embedment", Math.Round(MyW.RES.EL(MyW.RES.iExc(MyN)) - MyW.RES.EL(MyW.Nd), 3), DS.ProjectInfo.UnitL & " (available wall embedment)")
@@ -385,7 +386,7 @@ Partial Module MOD_DeepCalculator
             ShearL(ILMOM0) = QPevious
 
             'clear the values below the zero moment point
-            If ILMOM0 + 1 < MyW.Nd() Then
+            If ILMOM0 + 1 <= MyW.Nd() Then
                 MzR(ILMOM0) = 0.0
                 For i = ILMOM0 + 1 To MyW.Nd()
                     MzL(i) = 0.0
