@@ -482,13 +482,11 @@ SkipJump:
             WI(iCrit) = TEMP
 
             'set shears to zero
-            If iCrit + 1 < MyW.Nd Then
-                VJ(iCrit) = 0
-                For ii = iCrit + 1 To MyW.Nd
-                    VI(ii) = 0.0#
-                    VJ(ii) = 0.0#
-                Next
-            End If
+            VJ(iCrit) = 0
+            For ii = iCrit + 1 To MyW.Nd
+                VI(ii) = 0.0#
+                VJ(ii) = 0.0#
+            Next
 
         End If
 
@@ -571,7 +569,7 @@ SkipJump:
 
                                 Dim Hi As Double = MyW.RES.EL(ij - 1) - MyW.RES.EL(ij)
 
-                                If ELAX > MyW.RES.EL(ij) + Hi Then
+                                If ELAX > MyW.RES.EL(ij) + Hi / 2.0 Then
                                     'place the value on the upper bound
                                     Dim stemp As Double
                                     ' Nodes at or above ElPass use S, and nodes below it use Sact.
@@ -581,7 +579,7 @@ SkipJump:
                                         stemp = MyW.Sact
                                     End If
 
-                                    QL(ij - 1) = QL(ij - 1) + DS.LineLoads(ii).Px(MyN) * EngagedLoad_F
+                                    QL(ij - 1) = QL(ij - 1) + DS.LineLoads(ii).Px(MyN) * stemp * EngagedLoad_F
                                     'pass the local variable back out
                                     Exit For
                                 Else
