@@ -172,10 +172,10 @@ Partial Module MOD_DeepCalculator
         Dim cos_wall As Double
         cos_wall = 1.0R / ReturnWallInclinedCosSine(MyWinst)
 
-        ' When i2 is below i1, the loop reads EL(i - 1), so i2 must be at least 1.
+        ' When i2 is below i1, the loop reads EL(i + 1), up to EL(i1).
         If i2 < i1 Then  ' to DOWN
             For i = i1 - 1 To i2 Step -1
-                DELL = (MyW.RES.EL(i) - MyW.RES.EL(i - 1)) * cos_wall
+                DELL = (MyW.RES.EL(i) - MyW.RES.EL(i + 1)) * cos_wall
                 M1(i) = M1(i + 1) - 0.5 * wj(i) * DELL ^ 2 - (wi(i + 1) - wj(i)) * DELL ^ 2 / 6 + Vi(i + 1) * DELL
 
             Next
@@ -186,7 +186,7 @@ Partial Module MOD_DeepCalculator
                 M1(i) = M1(i - 1) - 0.5 * wj(i - 1) * DELL ^ 2 - (wi(i) - wj(i - 1)) * DELL ^ 2 / 6 - Vj(i - 1) * DELL
 
             Next
-            Return M1(MyW.Nd)
+            Return M1(i2)
         End If
     End Function
 
@@ -307,7 +307,7 @@ Partial Module MOD_DeepCalculator
             ' The rotation increment is (q L^3/6 + k L^4/24 + V L^2/2 + M L) / EI, with q the end
             ' load, k the gradient, and V and M taken at the lower node. An EI of zero for this
             ' element and stage gives an infinite increment.
-            DELTHETA = 1 / El_ELi * (loadC * DELL ^ 3 / 6 + DELTHETA * DELL ^ 4 / 24 + FFc1 * DELL ^ 2 / 2 + FFc2 * DELL)
+            DELTHETA = 1 / El_ELi * (momC * DELL ^ 3 / 6 + DELTHETA * DELL ^ 4 / 24 + FFc1 * DELL ^ 2 / 2 + FFc2 * DELL)
             If DELTHETA <> 0 Then
                 i = i
             End If
@@ -325,7 +325,7 @@ Partial Module MOD_DeepCalculator
         Dim loadC As Double, momC As Double, FFC3 As Double, TponCant As Double
         Dim UnitLD As Double = 1.0R
         Dim UnitMP As Double = 1.0R
-        Dim UnitEI As Double = 144.0R
+        Dim UnitEI As Double = 1.0R / 144.0R
         Dim UnitMomDisp As Double = 1
         Dim ConvUnitDeflCant As Double = 12.0R
         Dim ConvUnitTH As Double = 1.0R
@@ -373,7 +373,7 @@ Partial Module MOD_DeepCalculator
 
 
             ' Each node adds the slope at the node below times the element length.
-            DX1(i) = DX1(i + 1) + 1.0 / El_ELi * FFC3 + TH(i + 1) * DELL
+            DX1(i) = DX1(i + 1) + 1.0 / El_ELi * TponCant + TH(i + 1) * DELL
         Next
         ' Scaling is applied once at the end, so the loop works entirely in the working length
         ' unit.
