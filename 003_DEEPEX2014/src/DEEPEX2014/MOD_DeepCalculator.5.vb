@@ -108,7 +108,7 @@ Partial Module MOD_DeepCalculator
 
                 If R.Type <> 14 Then  'we can only do this if it you have exactly 4 corners or less
 
-                    If R.y(1) = R.y(2) And R.y(2) > MyW.X Then
+                    If R.y(1) = R.y(2) And R.x(2) > MyW.X Then
 
                         ' Point 3 is appended only if it is not above the last left-profile point.
                         ' Point 2 is always appended after it.
@@ -343,6 +343,9 @@ Partial Module MOD_DeepCalculator
 
                 MyB.CopyTo(Tboring, False, False)
 
+
+                'if the boring is in a zone then change it
+                MOD_SoilZone.SoilZone.AdjustBoringForZones(Tboring, MyN, X, MySoils, DS.SoilZones)
 
                 SVE = SVE_BASE(MyN, X, Y, ELW, u, MyST, Tboring, MyW, AddWaterAboveY, MyU, MySoils, DS, R, p3)
 
