@@ -252,7 +252,7 @@ reindex2:
         ' ToeIndexes is sorted, so the first support below the base cuts off every later entry as
         ' well.
         For KK = 0 To iPeel
-            If ToeIndexes(KK) > ToeIndex Then
+            If (ToeIndex >= 0 AndAlso ToeIndexes(KK) > ToeIndex) OrElse (ToeIndex < 0 AndAlso MyW.RES.EL(ToeIndexes(KK)) < TOPEL) Then
                 iPeel = KK - 1
                 ReDim Preserve ToeIndexes(iPeel)
                 ReDim Preserve SupportIndexes(iPeel)
@@ -530,7 +530,7 @@ reindex2:
         Place_Moment(MyN, MyW, MJ, VI, VJ, DL, EL, QL, Winst)
         Recorrect_Fixed_FEM_M(MJ, MyW, ToeIndexes(0), ToeIndexes(NBILIN), m2s(0), m1s(NBILIN))
         SetUpWallEI(MyW, MyN, MJ, MyU, DS, DS.GetWallSection(Windex, P3), DS.UseRT_Wall(Windex), Windex, P3)
-        MyM = MJ(ToeIndex)
+        If ToeIndex >= 0 Then MyM = MJ(ToeIndex)
         If ToeIndex < MyW.Nd Then MyM = MJ(ToeIndex + 1)
         If Not NEWFIXITY Then 'Unchanged 
             'now, supress moments one node past the fixity point and recalculagte shear displacements
@@ -559,8 +559,8 @@ reindex2:
         Else
             Place_CantSlope(MyN, MyW, DSLOPE, MJ, VI, VJ, DL, EL, QL, DS.ProjectInfo, Winst)
             Place_CantDeflections(MyN, MyW, DDX, DxCant, DSLOPE, MJ, VI, VJ, DL, EL, QL, DS.ProjectInfo, Winst)
-            Reallign_DX(MyN, MyW, ToeIndexes(NBILIN), ToeIndexes(iPeel - 1), DDX, 0.0, 0.0, False, True, True)
-            If iPeel - 1 > 1 Then
+            If iPeel > 0 Then Reallign_DX(MyN, MyW, ToeIndexes(NBILIN), ToeIndexes(iPeel - 1), DDX, 0.0, 0.0, False, True, True)
+            If iPeel - 1 >= 1 Then
                 For KK = iPeel - 1 To 1 Step -1
                     Try
                         Reallign_DX(MyN, MyW, ToeIndexes(KK), ToeIndexes(KK - 1), DDX, 0.0, 0.0, False, True, False)
@@ -648,9 +648,11 @@ reindex2:
         If iPeel > I Then
             'find what the original reactions were.....and apportion the reactions
             For KK = 0 To I
-                SumM = MyW.RES.EL(ToeIndexes(KK))
+                NSAME = Array.IndexOf(ToeIndexes, REINDEX(KK))
+                If NSAME < 0 Then Continue For
+                SumM = MyW.RES.EL(ToeIndexes(NSAME))
                 For J = 0 To iNEW(KK)
-                    MYT = VJCs(KK) / (iNEW(KK) + 1)
+                    MYT = VJCs(NSAME) / (iNEW(KK) + 1)
                     Place_SupportReaction(MyN, MySP(DELSUPPORTS(KK, J)), MyW.S, MYT, DR_Side, Windex, OptRecordXML, MyXML, FSeffectActions, Winst, DS.ProjectInfo)
                 Next J
             Next KK
