@@ -214,11 +214,11 @@ Start:
             Exit Sub
         End If
 
-        ' When the lowest support sits on the excavation node above the wall bottom, skiptoplug
+        ' When the lowest support sits on the excavation node, at or above the wall bottom, skiptoplug
         ' stops the span loops one support early, because there is no span below it.
         If SpIndex(SP_A_Count) = iForExc Then
             If Not statictoplug Then
-                If iForExc < MyW.Nd Then
+                If iForExc <= MyW.Nd Then
                     IsSpanM1 = SP_A_Count
                     skiptoplug = 1
                 End If
@@ -495,13 +495,15 @@ Start:
         'Site shear and moment
         Place_Shear(MyN, MyW, Vrm1, Vim1, tx, ty, eW, AJV, Winst)
 
-        ' SpIndex(1) must exist here. The span 0-1 pass overwrites the moment at support 0, so it
+        ' When SpIndex(1) exists, the span 0-1 pass overwrites the moment at support 0, so it
         ' is restored from X2. Lower span ends are set to zero moment as pins.
         Place_MomentFromNodeToNode(MyN, MyW, Mnd, Vrm1, Vim1, tx, ty, eW, 0, SpIndex(0), Winst)
         X2 = Mnd(SpIndex(0))
-        Place_MomentFromNodeToNode(MyN, MyW, Mnd, Vrm1, Vim1, tx, ty, eW, SpIndex(0), SpIndex(1), Winst)
-        Mnd(SpIndex(1)) = 0
-        Mnd(SpIndex(0)) = X2
+        If SpIndex.GetUpperBound(0) > 0 Then
+            Place_MomentFromNodeToNode(MyN, MyW, Mnd, Vrm1, Vim1, tx, ty, eW, SpIndex(0), SpIndex(1), Winst)
+            Mnd(SpIndex(1)) = 0
+            Mnd(SpIndex(0)) = X2
+        End If
 
         If SpIndex.GetUpperBound(0) > 1 Then
             For i = 1 To SpIndex.GetUpperBound(0) - 1
@@ -670,14 +672,18 @@ Start:
         If SP_A_Count > j Then
 
             For i = 0 To j
-                X1 = MyW.RES.EL(SpIndex(i))
+                For iForExc = 0 To IsSpanM1
+                    If SpIndex(iForExc) = TempSpInd(i) Then
+                        X1 = MyW.RES.EL(SpIndex(iForExc))
 
-                For K = 0 To SPeliSort(i)
-                    ' The node's reaction is split equally among its supports. For example, 90
-                    ' over 3 supports gives 30 each.
-                    X2 = Gm1(i) / (SPeliSort(i) + 1)
-                    Place_SupportReaction(MyN, MySP(CInt(SPeliSort_Index(i, K))), MyW.S, X2, DR_Side,
-                                          Windex, OptRecordXML, MyXML, FSeffectActions, Winst, DS.ProjectInfo)
+                        For K = 0 To SPeliSort(i)
+                            ' The node's reaction is split equally among its supports. For example, 90
+                            ' over 3 supports gives 30 each.
+                            X2 = Gm1(iForExc) / (SPeliSort(i) + 1)
+                            Place_SupportReaction(MyN, MySP(CInt(SPeliSort_Index(i, K))), MyW.S, X2, DR_Side,
+                                                  Windex, OptRecordXML, MyXML, FSeffectActions, Winst, DS.ProjectInfo)
+                        Next
+                    End If
                 Next
             Next
         End If
