@@ -220,7 +220,7 @@ Partial Module MOD_DeepCalculator
         ' support above it gets the base appended with support index -1, an end with no support.
         If (iToeBase_c(MyAdd) = VBelowExcav) Then
             If iSwiwtchToVirtual = False Then
-                If VBelowExcav < MyW.Nd Then
+                If VBelowExcav <= MyW.Nd Then
                     B0 = MyAdd
                     iWithVirtual = 1
                 End If
@@ -544,7 +544,7 @@ Partial Module MOD_DeepCalculator
             ' NewM(i1) starts at 0 and keeps the largest MFemb times DR_Side over span i1. Its end
             ' value is minus that times the percent, e.g. 10 percent of 50 gives -5.
             ' ToeAbovExcavBase(MyAdd + 1) stays 0.
-            For i1 = MyAdd To 0 Step -1
+            For i1 = B0 - 1 To 0 Step -1
                 For i3 = iToeBase_c(i1 + 1) To iToeBase_c(i1) Step -1
                     'this is to eliminate the cantilever portion of the net
                     NewM(i1) = Math.Max(MFemb(i3) * DR_Side, NewM(i1))
@@ -560,7 +560,7 @@ Partial Module MOD_DeepCalculator
 
             Array_Copy(MFemb, Pa, -1)
 
-            For i1 = MyAdd To 0 Step -1
+            For i1 = B0 - 1 To 0 Step -1
 
                 ' Pa is reshaped between the two span ends and copied back to MFemb. The shared
                 ' support is then reset to 0 in Pa, so the span above starts from 0 there.
@@ -585,7 +585,7 @@ Partial Module MOD_DeepCalculator
             Place_CantDeflections(MyN, MyW, DXCant, Ecantslopedeflectend, SCant, MFemb, Vtemp, Dxtemp, Wy, P, VIVB, DS.ProjectInfo, MyWinst)
             Reallign_DX(MyN, MyW, iToeBase_c(B0), iToeBase_c(MyAdd - 1), DXCant, 0, 0, False, True, True)
 
-            If MyAdd - 1 > 1 Then
+            If MyAdd - 1 >= 1 Then
                 For i1 = MyAdd - 1 To 1 Step -1
                     Try
                         Reallign_DX(MyN, MyW, iToeBase_c(i1), iToeBase_c(i1 - 1), DXCant, 0, 0, False, True, False)
@@ -689,12 +689,14 @@ Partial Module MOD_DeepCalculator
         If MyAdd > NumDistinct Then
 
             For i1 = 0 To NumDistinct
-                M = MyW.RES.EL(iToeBase_c(i1))
+                i3 = Array.IndexOf(iToeBase_c, itemp(i1))
+                If i3 < 0 Then Continue For
+                M = MyW.RES.EL(iToeBase_c(i3))
 
                 For i2 = 0 To VBcounter(i1)
                     ' Each support at a shared node gets an equal share, e.g. 90 over three
                     ' supports gives 30 each.
-                    RD = Mtemp(i1) / (VBcounter(i1) + 1)
+                    RD = Mtemp(i3) / (VBcounter(i1) + 1)
 
                     Place_SupportReaction(MyN, MySP(CInt(VB(i1, i2))), MyW.S, RD, DR_Side, Windex, OptRecordXML, MyXML, FSeffectActions, MyWinst, DS.ProjectInfo)
                 Next
