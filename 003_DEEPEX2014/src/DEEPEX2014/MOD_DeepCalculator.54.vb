@@ -111,6 +111,7 @@ Startover:
                     End If
                 Next g
             Next f
+            Array.Sort(PointsNearEL)
             h = PointsNearEL.GetUpperBound(0)
 
             ' Starting at -1 leaves each count as the number of supports at that node minus one.
@@ -386,7 +387,7 @@ Startover:
                     ToeReq = FX_M2(MyN, VI, VJ, QL, NEC_I(f - 1), NEC_I(f), MyW)
                     temp_rav(f) = ToeReq
                 Next f
-                temp_rav(1) = 0
+                If j > 0 Then temp_rav(1) = 0
                 For f = 0 To j
                     Ld = temp_rav(f) + temp_lav(f)  'check direct force for driving moment
                     T(f) = -AxL(f) * Ld
@@ -436,10 +437,10 @@ Startover:
                 Try
                     For f = 0 To NEC_I(0) - 1
                         ' Trapezoid rule per element, plus line loads. TX(0) is the load from the
-                        ' wall top to the first support, including QL at that node.
+                        ' wall top to the first support, including QL at that node when no span lies below.
                         TX(0) += ((VJ(f) + VI(f + 1)) * powi * (MyW.RES.EL(f) - MyW.RES.EL(f + 1))) / 2 + QL(f)
                     Next f
-                    TX(0) += QL(NEC_I(0))
+                    If j = 0 AndAlso Not SpanToToe Then TX(0) += QL(NEC_I(0))
                 Catch ex As Exception
                     TX(0) = 0
                 End Try
@@ -608,10 +609,10 @@ Startover:
                             'we need to place the negative displacement provided at the base to the fix point, the negative point is expected to be conservative
                             'the negative DX is the MayDX * Percent (-1,-.25)
                             For i = NEC_I(EmbedCount) To l
-                                ' ProjectedShoringForce starts at 0, so only positive dx counts.
-                                ' Wholly negative displacements give 0. The variable holds a
+                                ' ProjectedShoringForce starts at 0, so only dx toward DR_Side counts.
+                                ' Displacements wholly the other way give 0. The variable holds a
                                 ' displacement here.
-                                ProjectedShoringForce = Math.Max(ProjectedShoringForce, dx(i))
+                                ProjectedShoringForce = Math.Max(ProjectedShoringForce, dx(i) * DR_Side)
                             Next i
                             ProjectedShoringForce = -ProjectedShoringForce * DR_Side
                             MyXML.Add_SimpleText("Displacements at bottom span to fixity point realligned to match Caltrans practice")
@@ -629,11 +630,11 @@ Startover:
                         Dim Lmar_span() As Double
                         Dim Mmod_span() As Double
                         Dim TempM1() As Double
-                        ' The spans reach NEC_I(EmbedCount + 1), so this needs the fixity node
-                        ' appended at 255.
+                        ' The spans reach NEC_I(j), the fixity node appended at 255 or the lowest
+                        ' support sitting on it.
                         ReDim Lmar_span(EmbedCount)
                         ReDim Mmod_span(EmbedCount + 1)
-                        For i = EmbedCount To 0 Step -1
+                        For i = j - 1 To 0 Step -1
                             ' Lmar_span starts at 0, so a span whose moment never takes the
                             ' DR_Side sign gives no support moment. For example, a span peak of
                             ' 100 at 10 percent puts -10 at its upper support.
@@ -648,7 +649,7 @@ Startover:
                         Mmod_span(0) = M1(NEC_I(0))
 
                         Array_Copy(M1, TempM1, -1)
-                        For i = EmbedCount To 0 Step -1
+                        For i = j - 1 To 0 Step -1
                             Reallign_M(MyN, MyW, NEC_I(i + 1), NEC_I(i), TempM1, Mmod_span(i + 1), Mmod_span(i))
                             For k = NEC_I(i + 1) To NEC_I(i) Step -1
                                 M1(k) = TempM1(k)
@@ -682,7 +683,7 @@ Startover:
                     'For/j the shoring condition dx should be 0 at bottom and max at top of sheet pile
                     Reallign_DX(MyN, MyW, NEC_I(j), NEC_I(EmbedCount - 1), dx, 0, 0, False, True, True)
                     'Full System
-                    If EmbedCount - 1 > 1 Then
+                    If EmbedCount - 1 >= 1 Then
                         For f = EmbedCount - 1 To 1 Step -1
                             Try
                                 Reallign_DX(MyN, MyW, NEC_I(f), NEC_I(f - 1), dx, 0, 0, False, True, False)
