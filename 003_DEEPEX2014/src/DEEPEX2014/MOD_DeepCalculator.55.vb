@@ -81,7 +81,7 @@ Partial Module MOD_DeepCalculator
         M2 = 0.0
         For i = nStart To nFinish - 1
             Z = f * (MyW.RES.EL(nStart) - MyW.RES.EL(i + 1))
-            q1 = L - q1
+            q1 = L - Z
             M2 += QL(i + 1) * q1 * q1 * Z / (L ^ 2)
         Next
 
@@ -138,7 +138,7 @@ Partial Module MOD_DeepCalculator
 
         For i = nStart To nFinish - 1
             Z = MyW.RES.EL(nStart) - MyW.RES.EL(i + 1)
-            q1 = L - q1
+            q1 = L - Z
             M2 += QL(i + 1) * q1 * Z * Z / (L ^ 2)
         Next
 
@@ -421,7 +421,7 @@ Partial Module MOD_DeepCalculator
         Next
         '------------------------------------------------
         FEM = FEMbot - M1(iFN)
-        For i = iFN To Max(iST - 1, 0) Step -1
+        For i = iFN To iST Step -1
             ' When iST equals iFN the span has no length, so the ramp is skipped to avoid dividing
             ' by zero.
             If iST <> iFN Then
@@ -585,7 +585,7 @@ SidePresRESw, Elpass, -1, DR_Side, WaterFDR, WaterFRES, UseNetWaterMethodB, UseT
 
             If M1DR <> 0 Then
 
-                FSrot = Math.Abs(M1 / Mdrive)
+                FSrot = Math.Abs(Mresist / Mdrive)
 
                 tempECHO &= MySpaceS & "*    Moment based wall embedment safety factor FSrotation = Mres/Mdr = " & Math.Round(FSrot, 3) & vbNewLine
                 If OptReportXML = True Then MyXML.Add_TwoParameterFraction("FS", "rotation", "M", "res", "M", "drive", Math.Round(FSrot, 3), " (rotational safety factor)")
