@@ -342,10 +342,10 @@ Partial Module MOD_DeepCalculator
                         ElseIf dW > 0.0 Then
                             dW *= WaterFRES
                         End If
-
-                        wi(i) += SpIW * (dW)
-                        wj(i) += SqIW * (dW)
                     End If
+
+                    wi(i) += SpIW * (dW)
+                    wj(i) += SqIW * (dW)
                 End If
             Else
                 If MyW.RES.EL(i) > ELpass Then
@@ -617,10 +617,10 @@ Partial Module MOD_DeepCalculator
                         ElseIf dW > 0.0 Then
                             dW *= WaterFRES
                         End If
-
-                        wi(i) += SpIW * (dW)
-                        wj(i) += SqIW * (dW)
                     End If
+
+                    wi(i) += SpIW * (dW)
+                    wj(i) += SqIW * (dW)
                 End If
             Else
                 If MyW.RES.EL(i) > ELpass Then
