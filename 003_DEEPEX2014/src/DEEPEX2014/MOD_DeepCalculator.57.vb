@@ -86,12 +86,12 @@ Partial Module MOD_DeepCalculator
                 QLNEG(i) = Min(QL(i), 0)        'Left is driving - (In excavation)
             Next i
             'DR1
-            M_DR1 = Mbot_about_iTOE(i_SP, iExcav1, MyW, QLNEG, WI, WJ, 0, 1, MyWinst)
+            M_DR1 = Mbot_about_iTOE(i_SP, iExcav1, MyW, QLPOS, WI, WJ, 0, -1, MyWinst)
             ' Mbot_about_iTOE returns the negated sum, so Abs keeps both moments positive for the
             ' ratio.
             M_DR1 = Math.Abs(M_DR1)
             'RES1
-            M_RES1 = Mbot_about_iTOE(i_SP, iExcav1, MyW, QLPOS, WIc, WJc, 0, -1, MyWinst)
+            M_RES1 = Mbot_about_iTOE(i_SP, iExcav1, MyW, QLNEG, WIc, WJc, 0, 1, MyWinst)
             M_RES1 = Math.Abs(M_RES1)
         Else
             ' With DR_Side > 0 the roles swap and the negative parts drive.
