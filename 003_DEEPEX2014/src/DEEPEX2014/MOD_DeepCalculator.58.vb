@@ -344,7 +344,7 @@ Partial Module MOD_DeepCalculator
                 If FXN(j) >= FXdrive + FXdriveTop Then
                     ' Length from excavation level down to node j; it is kept when no
                     ' interpolation applies.
-                    ReqToe = MyW.RES.EL(MyW.RES.iExc(MyN)) - MyW.RES.EL(j)
+                    ReqToe = (MyW.RES.EL(MyW.RES.iExc(MyN)) - MyW.RES.EL(j)) * InvCos
                     If Math.Abs(FXdrive + FXdriveTop) > 0 Then
                         ' Node 0 has no node above it, so no interpolation is done there.
                         If j > 0 Then
