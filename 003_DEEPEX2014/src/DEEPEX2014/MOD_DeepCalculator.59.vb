@@ -393,7 +393,7 @@ jump1:
 
         If FS > 0 Then
             'LOCATE THE ELEVATION NEEDED
-            For k = MyW.RES.iExc(MyN) To iDB
+            For k = Max(MyW.RES.iExc(MyN), iFXdrive + 1) To iDB
                 ' Unlike the total method, resistance and driving are compared at the same node k.
                 ' The required toe is the first depth where the two cumulative sums balance.
                 If Qres(k) >= Qmob(k) Then
