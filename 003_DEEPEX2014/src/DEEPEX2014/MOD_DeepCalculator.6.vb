@@ -180,7 +180,7 @@ Partial Module MOD_DeepCalculator
                     Next
                     'adding the surface water level behavior
                     If wh > MyB.MyLayers(1).EL Then
-                        dH = dH + (wh - MyB.MyLayers(1).EL) * (MySoils(MyB.MyLayers(1).LayerIndx).gt - MySoils(MyB.MyLayers(1).LayerIndx).gd)
+                        dH = dH + Math.Max(wh - Math.Max(MyB.MyLayers(1).EL, Math.Max(ELW, Y)), 0.0R) * (MySoils(MyB.MyLayers(1).LayerIndx).gt - MySoils(MyB.MyLayers(1).LayerIndx).gd)
                     End If
                 End If
 
@@ -454,7 +454,7 @@ Partial Module MOD_DeepCalculator
         ' bottom, z). Repeated elevations are skipped so no interval has zero thickness. ii(k) is
         ' the soil of the interval under xx(k).
         For i = indexUP To indexDown
-            Dim EL = Math.Min(B.MyLayers(i).EL, o.z)
+            Dim EL = Math.Min(B.MyLayers(i).EL, Math.Min(o.z, zSUR))
             If EL >= z And EL > ELB Then
                 If Not xx.Contains(EL) Then
                     xx.Add(EL)
@@ -694,7 +694,7 @@ Partial Module MOD_DeepCalculator
 
                 AlphaRad = Math.Atan((Y(0) - Y(ubX)) / Math.Abs(X(ubX) - X(0)))
 
-                bL = PointsBelongToLine(ST.SurfaceL(0).x, ST.SurfaceL(0).Y, ST.SurfaceL(ubX).x, ST.SurfaceL(ubX).Y, X, Y, minCP)
+                bL = PointsBelongToLine(X(0), Y(0), X(ubX), Y(ubX), X, Y, minCP)
             Else
                 ubX = ST.SurfaceR.GetUpperBound(0)
                 ReDim X(ubX), Y(ubX)
@@ -710,18 +710,19 @@ Partial Module MOD_DeepCalculator
 
                 ubX = X.GetUpperBound(0)
                 For ii = ubX To XssCP + 1 Step -1
-                    Xss(ii) = X(ii - 1)
-                    Yss(ii) = Y(ii - 1)
+                    Xss(ii - XssCP) = X(ii)
+                    Yss(ii - XssCP) = Y(ii)
                 Next
 
 
                 Xss(0) = Xbase
                 Yss(0) = Yss_base
 
+                ubX = Xss.GetUpperBound(0)
 
                 AlphaRad = Math.Atan((Yss(ubX) - Yss(0)) / Math.Abs(Xss(ubX) - Xss(0)))
 
-                bL = PointsBelongToLine(ST.SurfaceR(0).x, ST.SurfaceR(0).Y, ST.SurfaceR(ubX).x, ST.SurfaceR(ubX).Y, Xss, Yss, minCP)
+                bL = PointsBelongToLine(Xss(0), Yss(0), Xss(ubX), Yss(ubX), Xss, Yss, minCP)
             End If
 
 
