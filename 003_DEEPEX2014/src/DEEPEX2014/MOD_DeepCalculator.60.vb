@@ -352,7 +352,7 @@ Remove_Repeated_Trib:
                         If MyL(t).WallIndex = Windex Then
                             ' The strict < keeps a load lying exactly on a band top out of this
                             ' loop; the next loop assigns it.
-                            If MyL(t).Z(MyN) < MyW.RES.EL(S1(k)) And MyW.RES.L > MyW.RES.EL(S1(k + 1)) Then
+                            If MyL(t).Z(MyN) < MyW.RES.EL(S1(k)) And MyL(t).Z(MyN) > MyW.RES.EL(S1(k + 1)) Then
                                 qLoadFactor = LoadFactor_LineLoad(MyN, MyL(t), t, DS, MyST, TempUserCode, SoilCase1, EchoString, DR_Side, UseStandardFactorB, StandardFactor, MySpaceS)
                                 Ftemp(k) = Ftemp(k) + MyL(t).Px(MyN) * (0 - DR_Side) * qLoadFactor
                             End If
@@ -381,8 +381,8 @@ Remove_Repeated_Trib:
                                     ' A load exactly on an interior band boundary is split half to
                                     ' each adjoining support, e.g. Px 10, factor 1.2 and DR_Side 1
                                     ' give -6 to each.
+                                    Ftemp(k - 1) = Ftemp(k - 1) + (0 - DR_Side) * MyL(t).Px(MyN) / 2.0 * qLoadFactor     'from interior support
                                     Ftemp(k) = Ftemp(k) + (0 - DR_Side) * MyL(t).Px(MyN) / 2.0 * qLoadFactor     'from interior support
-                                    Ftemp(k + 1) = Ftemp(k + 1) + (0 - DR_Side) * MyL(t).Px(MyN) / 2.0 * qLoadFactor     'from interior support
                                 End If
                             End If
 
@@ -416,7 +416,7 @@ LoadToeConcentrated:
                     If MyL(t).WallIndex = Windex Then
                         ' Loads below the lowest support's upper band boundary are added to Ftemp1
                         ' as a concentrated load at the base.
-                        If MyL(t).Z(MyN) < MyW.RES.EL(S1(NLayer)) And MyW.RES.L >= MyW.RES.EL(SupportEl(NLayer)) Then
+                        If MyL(t).Z(MyN) < MyW.RES.EL(S1(NLayer)) And MyL(t).Z(MyN) >= MyW.RES.EL(SupportEl(NLayer)) Then
                             qLoadFactor = LoadFactor_LineLoad(MyN, MyL(t), t, DS, MyST, TempUserCode, SoilCase1, EchoString, DR_Side, UseStandardFactorB, StandardFactor, MySpaceS)
                             Ftemp1 = Ftemp1 + MyL(t).Px(MyN) * (0 - DR_Side) * qLoadFactor
                         End If
