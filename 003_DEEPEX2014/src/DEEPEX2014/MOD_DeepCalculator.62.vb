@@ -109,7 +109,7 @@ Partial Module MOD_DeepCalculator
         If DR_Side = 1 Then
             For i = MyW.RES.iExc(MyN) To ND
                 If tvj(i) >= 0 And i < ND Then
-                    If Math.Abs(tvj(i)) >= Math.Abs(tvi(i - 1)) Then
+                    If Math.Abs(tvj(i)) <= Math.Abs(tvi(i - 1)) Then
                         i_Ex = i
                         GoTo DONE_iex
                     Else
@@ -200,7 +200,7 @@ DONE_iex:
             M2(0) = 0
         End Try
         If UseOtherCode = False Then
-            For i = 0 To nToeSprt
+            For i = 0 To ibot - 1
                 Dim EL0 As Double, EL1 As Double, V0 As Double, V1 As Double
                 EL0 = MyW.RES.EL(i_ToeSprt(i))
                 EL1 = MyW.RES.EL(i_ToeSprt(i + 1))
@@ -247,7 +247,7 @@ DONE_iex:
             ' every balancing moment to the far end of its span, then rebalances only those
             ' carried moments.
             For ITER = 1 To 80
-                For i = 0 To nToeSprt
+                For i = 0 To ibot - 1
                     DM1(i + 1) = H2(i) / 2
                     DM2(i) = H1(i + 1) / 2
                     M2(i + 1) = M2(i + 1) + DM1(i + 1)
@@ -324,7 +324,7 @@ DONE_iex:
         ' Continuity correction: the net end moment of a span divided by its length is added to
         ' the upper reaction and taken from the lower one.
         If UseOtherCode = False Then
-            For i = 0 To nToeSprt
+            For i = 0 To ibot - 1
                 AREA = M1(i) + M2(i + 1)
                 RDT(i) = -AREA / de(i)
                 RDT2(i + 1) = AREA / de(i)
