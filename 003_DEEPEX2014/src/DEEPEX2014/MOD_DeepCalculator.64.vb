@@ -76,9 +76,10 @@ Partial Module MOD_DeepCalculator
         End If
 
         If ST.Resist_PressureMethod = 1 Then
-            ' This runs after the recording above, so the report shows the Rankine KP even when
-            ' Caquot-Kerisel replaces it here.
+            ' This runs after the recording above, so the Caquot-Kerisel KP that replaces it here
+            ' is recorded separately.
             KP = Kp_CaquotKerisel(SPR.Fr(MyN), 0, 0, True, True)
+            If OptRecordXML = True And V4 <> 0 Then MyXML.Add_SimpleEqual("K", "p.h", Math.Round(KP, 3), " Caquot-Kerisel, horizontal ground.")
         End If
 
         ' soil is moving toward wall on the left
@@ -101,7 +102,7 @@ Partial Module MOD_DeepCalculator
                 sSub(1) = "v.tot"
                 sSym(2) = "+ 2 Su (K"
             End If
-            MyXML.Add_MergeGeneric(GREEK_Sigma, "h.p.Rankine", sPre, sSym, sSub, sExp, Math.Round(SPR.Sp(MyN), 3), MyI.UnitS & " for horizontal ground.")
+            MyXML.Add_MergeGeneric(GREEK_Sigma, If(ST.Resist_PressureMethod = 1, "h.p.CaquotKerisel", "h.p.Rankine"), sPre, sSym, sSub, sExp, Math.Round(SPR.Sp(MyN), 3), MyI.UnitS & " for horizontal ground.")
             MyXML.Add_SimpleEqual(GREEK_ALPHA, "KpC", Math.Round(KpC, 3), " factor for cohesive adhesion on vertical face.")
             ' So is reported as already stored on the spring. This method does not compute it.
             MyXML.Add_SimpleEqual("K", "o", Math.Round(SPR.Ko(MyN), 3), " at-rest lateral pressure coef. from soil layer data.")
