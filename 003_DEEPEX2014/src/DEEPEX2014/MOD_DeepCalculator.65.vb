@@ -470,7 +470,7 @@ Partial Module MOD_DeepCalculator
 
             DS.LayerLines(0).GenerateEquivalentBoringAtX(0, x2, DS, TestObjLeft, MySoils, P3)
 
-            C = ModMain.LayerAt_XYZ(CInt(x1), x1, MyW.RES.EL(ws), MyST(0), TestObjLeft, Winst,
+            C = ModMain.LayerAt_XYZ(CInt(x2), x2, MyW.RES.EL(ws), MyST(0), TestObjLeft, Winst,
                                     DS, 0, Soils, P3)
 
             LI = C
@@ -585,7 +585,7 @@ Partial Module MOD_DeepCalculator
 
             DS.LayerLines(0).GenerateEquivalentBoringAtX(0, x2, DS, TestObjLeft, MySoils, P3)
 
-            C = ModMain.LayerAt_XYZ(CInt(x1), x1, MyW.RES.EL(ws), MyST(0), TestObjLeft, Winst,
+            C = ModMain.LayerAt_XYZ(CInt(x2), x2, MyW.RES.EL(ws), MyST(0), TestObjLeft, Winst,
                                     DS, 0, Soils, P3)
 
             LI = C
@@ -634,7 +634,6 @@ Partial Module MOD_DeepCalculator
 
 
                 If MySoils(C).SoilType = ModMain.enumSoilType.IsCohesive_ Then
-                    MyW.SpLI(ws).SoilType(ss) = ModMain.enumSoilType.IsCohesive_
                     MyW.SpRI(ws).SoilType(ss) = ModMain.enumSoilType.IsCohesive_
                     Select Case MyST(ss).UndrainedAnalysis
                         Case enumUndrainedAnalysis.None_
