@@ -174,6 +174,9 @@ Partial Module MOD_DeepCalculator
             MyW.SpLJ(MyI).fDM7 = MySoils(MyB.MyLayers(1).LayerIndx).f
             MyW.SpLI(MyI).Kx(MyN) = MySoils(MyB.MyLayers(1).LayerIndx).Kz
             MyW.SpLJ(MyI).Kx(MyN) = MySoils(MyB.MyLayers(1).LayerIndx).Kz
+            If DoUseSuProfiles Then
+              If UnconfinedCompression Then AdjustForSoilSpringSuProfiles(MyW.SpLJ(MyI), MySoils(MyB.MyLayers(1).LayerIndx), MyB.MyLayers(1).LayerIndx, MyN, MyB, DS, MyW.RES.EL(MyI), SUPROFS, k1)
+            End If
           Next
 
         Catch ex As Exception
