@@ -80,6 +80,8 @@ Namespace DEEPEX2014
                                             C = MySoils(MyB.MyLayers(CurN).LayerIndx).Su / (Conv * pm)
                                             Fr = 0
                                             SuAdjust = True
+                                        Else
+                                            C /= Pp
                                         End If
                                     Case 3 ' c and fi from undrained properties
                                         Fr = [Math].Atan([Math].Tan(Soils(MyB.MyLayers(CurN).LayerIndx).FRu * [Math].PI / 180) / pm)
@@ -119,6 +121,7 @@ Namespace DEEPEX2014
                             If AdjustYesNo AndAlso SuAdjust Then ' ADJUST FOR SuProfiles
                                 ' adjust for shear strength change with depth
                                 AdjustForSoilSpringSuProfiles(MyW.SpRI(j), MySoils(MyB.MyLayers(CurN).LayerIndx), MyB.MyLayers(CurN).LayerIndx, MyN, MyB, DS, MyW.Res.EL(j), SUPROFS, pm)
+                                AdjustForSoilSpringSuProfiles(MyW.SpRJ(j), MySoils(MyB.MyLayers(CurN).LayerIndx), MyB.MyLayers(CurN).LayerIndx, MyN, MyB, DS, MyW.Res.EL(j), SUPROFS, pm)
                             End If
                             ' same on left side
                             MyW.SpRJ(j).SoilIndex(MyN) = MyB.MyLayers(CurN).LayerIndx
@@ -146,7 +149,7 @@ Namespace DEEPEX2014
                 Case Is > 1
                     CurN = 1
                     For j = 0 To MyW.Nd
-                        Dim SuAdjust As Boolean
+                        Dim SuAdjust As Boolean = False
                         If CurN + 1 <= N Then
                             If MyW.Res.EL(j) < MyB.MyLayers(CurN).EL And MyW.Res.EL(j) > MyB.MyLayers(CurN + 1).EL Then
                                 CurN = CurN
@@ -232,7 +235,7 @@ Namespace DEEPEX2014
                     Next
                     CurN = 1
                     For j = 0 To MyW.Nd
-                        Dim SuAdjustI As Boolean
+                        Dim SuAdjustI As Boolean = False
                         If CurN + 1 <= N Then
                             If MyW.Res.EL(j) < MyB.MyLayers(CurN).EL And MyW.Res.EL(j) >= MyB.MyLayers(CurN + 1).EL Then
                                 CurN = CurN
