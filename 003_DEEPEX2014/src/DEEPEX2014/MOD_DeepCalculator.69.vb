@@ -68,7 +68,7 @@ Partial Module MOD_DeepCalculator
                 Dim MyOUT As New MOD_XmlResults.MyXML_Result
                 Dim SVEnew As Double
                 MySP.OCR(MyN) = MySPT.SetOCRatElevation(MyDepth, MyS, MySVE, SVEnew, MySVEcurrent, MyI)
-                MySP.Ko(MyN) = Ko_MayneKullhawy_1982_Sands(MySP.OCR(0), MyS.FR, True)
+                MySP.Ko(MyN) = Ko_MayneKullhawy_1982_Sands(MySP.OCR(MyN), MyS.FR, True)
             End If
         End If
 
