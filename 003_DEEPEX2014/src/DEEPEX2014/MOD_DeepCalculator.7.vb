@@ -224,7 +224,7 @@ Partial Module MOD_DeepCalculator
                 'in the remainder of the deep excavation; passive calcs are done ABOVE the wall top of
                 'active, so we add the load at this location
                 LoadSurcharge = PassiveP_LevelGround(MyN, MyST.SurfaceL(MyST.SurfaceL.GetUpperBound(0)).X, aa, MyST.WallTopActive, _
-                                    0.25, DS, LoadSurchargeLeft, LoadSurchargeRight, Winst, WatLevRight, MyB, MySoils, tempUserCode, UseCustomLineMode, MyST, P3)
+                                    0.25, DS, LoadSurchargeLeft, LoadSurchargeRight, Winst, WatLevLeft, MyB, MySoils, tempUserCode, UseCustomLineMode, MyST, P3)
             End If
             ' A temporary stage with a flat surface at aa, so SVE gives vertical stress as if the
             ' ground were level at the wall.
