@@ -51,6 +51,16 @@ Partial Module MOD_DeepCalculator
 
                             MyW.SpRI(i).LayerIndex(StageNo) = 1
                             MyW.SpRJ(i).LayerIndex(StageNo) = 1
+
+                            If MySoils(MyB.MyLayers(LayerCurrent).LayerIndx).SoilType = GenericSoilTypeEnum.cClay Then
+                                MyW.SpLI(i).InitialUndrained(StageNo) = MySoils(MyB.MyLayers(LayerCurrent).LayerIndx).IsUndrained
+                                MyW.SpLJ(i).InitialUndrained(StageNo) = MySoils(MyB.MyLayers(LayerCurrent).LayerIndx).IsUndrained
+                                MyW.SpRI(i).InitialUndrained(StageNo) = MySoils(MyB.MyLayers(LayerCurrent).LayerIndx).IsUndrained
+                                MyW.SpRJ(i).InitialUndrained(StageNo) = MySoils(MyB.MyLayers(LayerCurrent).LayerIndx).IsUndrained
+                            Else
+                                MyW.SpLI(i).InitialUndrained(StageNo) = False
+                                MyW.SpRI(i).InitialUndrained(StageNo) = False
+                            End If
                             ' Unit weights are divided by dConvUnitFactor. For example, gt = 120
                             ' with a factor of 1000 stores 0.12.
                             MyW.SpLI(i).gT(StageNo) = MySoils(MyB.MyLayers(LayerCurrent).LayerIndx).gt / dConvUnitFactor
@@ -134,9 +144,9 @@ Partial Module MOD_DeepCalculator
 
                     LayerCurrent = 1
 
-                    ' J-end pass. The layer index only moves down and by at most one layer per
-                    ' point, so points must come in decreasing elevation. A point that passes two
-                    ' layer tops at once stays one layer behind until later points catch up.
+                    ' J-end pass. The layer index only moves down, so points must come in
+                    ' decreasing elevation. A point that passes several layer tops at once moves
+                    ' down through all of them.
                     For i = 0 To MyW.Nd()
 
 
@@ -154,13 +164,13 @@ Partial Module MOD_DeepCalculator
                             ' layer for its J-end springs. The I-end pass below uses < and keeps
                             ' the upper layer. At a layer boundary the two ends of the same point
                             ' can therefore get different soils.
-                            If MyW.RES.EL(i) <= MyB.MyLayers(LayerCurrent + 1).EL Then
+                            Do While LayerCurrent + 1 <= MyB.Nlayers AndAlso MyW.RES.EL(i) <= MyB.MyLayers(LayerCurrent + 1).EL
 
 
                                 LayerCurrent = LayerCurrent + 1
 
 
-                            End If
+                            Loop
 
                         End If
 
@@ -237,9 +247,9 @@ Partial Module MOD_DeepCalculator
 
                             End If
 
-                            If MyW.RES.EL(i) < MyB.MyLayers(LayerCurrent + 1).EL Then
+                            Do While LayerCurrent + 1 <= MyB.Nlayers AndAlso MyW.RES.EL(i) < MyB.MyLayers(LayerCurrent + 1).EL
                                 LayerCurrent = LayerCurrent + 1
-                            End If
+                            Loop
 
                         End If
 
