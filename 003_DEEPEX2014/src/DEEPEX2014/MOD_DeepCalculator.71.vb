@@ -221,7 +221,7 @@ Partial Module MOD_DeepCalculator
                         MyW.SpLJ(myi).e50(MyN) = MyW.SpLI(myi).e50(MyN)
                         MyW.SpLJ(myi).k(MyN) = MyW.SpLI(myi).k(MyN)
                         MyW.SpLJ(myi).OCR(0) = MyB.MyLayers(n).OCR
-                        MyW.SpLJ(myi).Ko = MyW.SpLI(myi).Ko
+                        MyW.SpLJ(myi).Ko(MyN) = MyW.SpLI(myi).Ko(MyN)
 
                         ' nPoisson is not indexed by stage, so each call overwrites it. The caller
                         ' runs the right-side setup for all stages after the left side, so the
