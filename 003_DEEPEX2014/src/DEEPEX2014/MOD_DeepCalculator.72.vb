@@ -208,9 +208,9 @@ Partial Module MOD_DeepCalculator
                         ' elevation moves into that lower layer, so J springs at a boundary take
                         ' the layer below. The I-spring pass below uses a strict test and keeps
                         ' the layer above.
-                        If MyW.RES.EL(N2) <= MyB.MyLayers(I + 1).EL Then
+                        Do While I + 1 <= N1 AndAlso MyW.RES.EL(N2) <= MyB.MyLayers(I + 1).EL
                             I = I + 1
-                        End If
+                        Loop
                     End If
                     ' This clamps the pointer to the last layer, so nodes below the deepest layer
                     ' top stay in that layer.
@@ -305,10 +305,10 @@ Partial Module MOD_DeepCalculator
                             I = I ' no change
                         End If
 
-                        If MyW.RES.EL(N2) < MyB.MyLayers(I + 1).EL Then
+                        Do While I + 1 <= N1 AndAlso MyW.RES.EL(N2) < MyB.MyLayers(I + 1).EL
 
                             I = I + 1
-                        End If
+                        Loop
                     End If
                     I = Math.Min(I, N1)
 
@@ -396,7 +396,7 @@ Partial Module MOD_DeepCalculator
             ' is swallowed and J keeps the value MyN.
             J = DS.Soil_Changes.Count - 1
             If J < 0 Then
-                GoTo done
+                Exit Sub
             End If
 
         Catch ex As Exception
