@@ -154,7 +154,7 @@ Partial Module MOD_DeepCalculator
             MyW.SpLI(i).xMax(MyN) = 0
             ' The starting reaction is So times a bA width, and R0, Rmin and Rmax all start equal
             ' to it. So and bA must already be set for this stage.
-            MyW.SpLI(i).R(MyN) = MyW.SpLI(i).So(MyN) * MyW.SpLI(MyN).bA(MyN)
+            MyW.SpLI(i).R(MyN) = MyW.SpLI(i).So(MyN) * MyW.SpLI(i).bA(MyN)
             MyW.SpLI(i).R0(MyN) = MyW.SpLI(i).R(MyN)
             MyW.SpLI(i).Rmin(MyN) = MyW.SpLI(i).R(MyN)
             MyW.SpLI(i).Rmax(MyN) = MyW.SpLI(i).R(MyN)
@@ -167,7 +167,7 @@ Partial Module MOD_DeepCalculator
             MyW.SpLJ(i).x0(MyN) = 0
             MyW.SpLJ(i).xMin(MyN) = 0
             MyW.SpLJ(i).xMax(MyN) = 0
-            MyW.SpLJ(i).R(MyN) = MyW.SpLJ(i).So(MyN) * MyW.SpLJ(MyN).bA(MyN)
+            MyW.SpLJ(i).R(MyN) = MyW.SpLJ(i).So(MyN) * MyW.SpLJ(i).bA(MyN)
             MyW.SpLJ(i).R0(MyN) = MyW.SpLJ(i).R(MyN)
             MyW.SpLJ(i).Rmin(MyN) = MyW.SpLJ(i).R(MyN)
             MyW.SpLJ(i).Rmax(MyN) = MyW.SpLJ(i).R(MyN)
@@ -179,7 +179,7 @@ Partial Module MOD_DeepCalculator
             MyW.SpRI(i).x0(MyN) = 0
             MyW.SpRI(i).xMin(MyN) = 0
             MyW.SpRI(i).xMax(MyN) = 0
-            MyW.SpRI(i).R(MyN) = MyW.SpRI(i).So(MyN) * MyW.SpRI(MyN).bA(MyN)
+            MyW.SpRI(i).R(MyN) = MyW.SpRI(i).So(MyN) * MyW.SpRI(i).bA(MyN)
             MyW.SpRI(i).R0(MyN) = MyW.SpRI(i).R(MyN)
             MyW.SpRI(i).Rmin(MyN) = MyW.SpRI(i).R(MyN)
             MyW.SpRI(i).Rmax(MyN) = MyW.SpRI(i).R(MyN)
@@ -192,7 +192,7 @@ Partial Module MOD_DeepCalculator
             MyW.SpRJ(i).x0(MyN) = 0
             MyW.SpRJ(i).xMin(MyN) = 0
             MyW.SpRJ(i).xMax(MyN) = 0
-            MyW.SpRJ(i).R(MyN) = MyW.SpRJ(i).So(MyN) * MyW.SpRJ(MyN).bA(MyN)
+            MyW.SpRJ(i).R(MyN) = MyW.SpRJ(i).So(MyN) * MyW.SpRJ(i).bA(MyN)
             MyW.SpRJ(i).R0(MyN) = MyW.SpRJ(i).R(MyN)
             MyW.SpRJ(i).Rmin(MyN) = MyW.SpRJ(i).R(MyN)
             MyW.SpRJ(i).Rmax(MyN) = MyW.SpRJ(i).R(MyN)
