@@ -184,9 +184,9 @@ Partial Module MOD_DeepCalculator
                                             MyW.SpLI(ig).Fr(iStage) = SL(J).VAL * Math.PI / 180.0#
                                             MyW.SpRI(ig).Fr(iStage) = SL(J).VAL * Math.PI / 180.0#
                                         ElseIf IndexL_NEW(iStage) = 1 Then
-                                            dum1 = MyW.SpLI(J).Fr(iStage)
+                                            dum1 = MyW.SpLI(ig).Fr(iStage)
                                             MyW.SpRI(ig).Fr(iStage) = SL(J).VAL * Math.PI / 180.0#
-                                            MyW.SpLI(J).Fr(iStage) = dum1
+                                            MyW.SpLI(ig).Fr(iStage) = dum1
                                         End If
                                     Case SOIL_CHANGE.LAT
                                         MyW.SpLI(ig).Fr(iStage) = SL(J).VAL * Math.PI / 180.0#
@@ -1129,6 +1129,7 @@ NeXt_SSL_cATER:
                 End If
             Next
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
