@@ -94,7 +94,7 @@ doitx:
                                         SoilSpringPressuresKp(MyN, MyW.SpLI(i), MyW.SvL(i, MyN), ST, delta, False, Nothing, uw, PassToSpringReactions, MyW.SvTL(i, MyN), MyI, FS_PASS)
                                         SoilSpringPressuresKp(MyN, MyW.SpRI(i), MyW.SvR(i, MyN), ST, delta, False, Nothing, uw, PassToSpringReactions, MyW.SvTR(i, MyN), MyI, FS_PASS)
                                     ElseIf ST.DR_Side = 1 Then 'left spring only.. since it is opposite passive side
-                                        SoilSpringPressuresKp(MyN, MyW.SpLI(i), MyW.SvL(i, MyN), ST, delta, False, Nothing, uw, PassToSpringReactions, MyW.SvTR(i, MyN), MyI, FS_PASS)
+                                        SoilSpringPressuresKp(MyN, MyW.SpLI(i), MyW.SvL(i, MyN), ST, delta, False, Nothing, uw, PassToSpringReactions, MyW.SvTL(i, MyN), MyI, FS_PASS)
                                     End If
                             End Select
 
@@ -158,19 +158,19 @@ quitx:
     ''' </summary>
     Sub MODIFY_WALLsprings_ChangeKa(ByRef Windex As Integer, ByRef MyW As WallResults, ByRef MyN As Integer, ByRef SL As List(Of SOIL_CHANGE), ByRef ST As Stage, ByRef MyU As Integer, ByRef MySoils As List(Of Soil), ByRef MyI As ProjectInformation, PassToSpringReactions As Boolean, ByRef MyWinst As WallInstance, Optional FS_DRIVE As Double = 1.0)
         Dim i, j, k As Integer
-        ' Work continues only when SL holds exactly one soil change. An empty list also leaves the
+        ' With no soil changes there is nothing to apply, so an empty list leaves the
         ' routine here.
-        If SL.Count - 1 <> 0 Then Exit Sub
+        If SL.Count = 0 Then Exit Sub
         Dim stratum_L(MyW.Nd) As Boolean
         Dim stratum_R(MyW.Nd) As Boolean
         Dim uw As Double
         Try
             For kOuter As Integer = 0 To SL.Count - 1
 
-                ' The work below goes ahead only when some entry has VAR = 6. The loop that
+                ' The work below goes ahead only when some entry has VAR = 5. The loop that
                 ' applies the changes then acts only on entries with VAR = 5.
                 For k = 0 To SL.Count - 1
-                    If SL(k).VAR = 6 Then GoTo doitx
+                    If SL(k).VAR = 5 Then GoTo doitx
                 Next
 
                 GoTo quitx
@@ -226,7 +226,7 @@ doitx:
                                         SoilSpringPressuresKa(MyN, MyW.SpLI(i), MyW.SvL(i, MyN), ST, delta, False, Nothing, uw, PassToSpringReactions, MyW.SvTL(i, MyN), MyI, FS_DRIVE)
                                         SoilSpringPressuresKa(MyN, MyW.SpRI(i), MyW.SvR(i, MyN), ST, delta, False, Nothing, uw, PassToSpringReactions, MyW.SvTR(i, MyN), MyI, FS_DRIVE)
                                     ElseIf ST.DR_Side = 1 Then 'left spring only
-                                        SoilSpringPressuresKa(MyN, MyW.SpLI(i), MyW.SvL(i, MyN), ST, delta, False, Nothing, uw, PassToSpringReactions, MyW.SvTR(i, MyN), MyI, FS_DRIVE)
+                                        SoilSpringPressuresKa(MyN, MyW.SpLI(i), MyW.SvL(i, MyN), ST, delta, False, Nothing, uw, PassToSpringReactions, MyW.SvTL(i, MyN), MyI, FS_DRIVE)
                                     End If
                             End Select
 
