@@ -82,7 +82,7 @@ Partial Module MOD_DeepCalculator
             LayerNo = LayerAt_XYZ(MyN, xL(0), zL(0), MyST, MyB, myW, DS, False, Soils, P3)
 
             If Not (LayerNo < 0) Then
-                Tult(0) = tf_R(MyN, xL(0), zL(0), yAngle, Dia(0), MyST, GWT, myW, MyB, MyU, MySoils, tempUserCode, DS, False, UseSlopeCodeB, Slabs, Soils, P3)
+                Tult(0) = tf_R(MyN, xL(0), zL(0), MyTB.Angle, Dia(0), MyST, GWT, myW, MyB, MyU, MySoils, tempUserCode, DS, False, UseSlopeCodeB, Slabs, Soils, P3)
                 Gmod(0) = MySoils(MyB.MyLayers(LayerNo).LayerIndx).E / (2 * (1 + MySoils(MyB.MyLayers(LayerNo).LayerIndx).v))
                 mExp(0) = MySoils(MyB.MyLayers(LayerNo).LayerIndx).m
                 nFac(0) = 1 / 2 ^ mExp(0)
@@ -105,7 +105,7 @@ Partial Module MOD_DeepCalculator
                 LayerNo = LayerAt_XYZ(MyN, xL(i), zL(i), MyST, MyB, myW, DS, False, Soils, P3)
 
                 If Not (LayerNo < 0) Then
-                    Tult(i) = tf_R(MyN, xL(i), zL(i), yAngle, Tiebacks(MyTB.Index).Dfix, MyST, GWT, myW, MyB, MyU, MySoils, tempUserCode, DS, False, UseSlopeCodeB, Slabs, Soils, P3)
+                    Tult(i) = tf_R(MyN, xL(i), zL(i), MyTB.Angle, Tiebacks(MyTB.Index).Dfix, MyST, GWT, myW, MyB, MyU, MySoils, tempUserCode, DS, False, UseSlopeCodeB, Slabs, Soils, P3)
                     Gmod(i) = MySoils(MyB.MyLayers(LayerNo).LayerIndx).E / (2 * (1 + MySoils(MyB.MyLayers(LayerNo).LayerIndx).v))
                     mExp(i) = MySoils(MyB.MyLayers(LayerNo).LayerIndx).m
                     nFac(i) = 1 / 2 ^ mExp(i)
@@ -146,6 +146,7 @@ Partial Module MOD_DeepCalculator
                 ' friction here.
                 Tmob(0) = nFac(0) * Tult(0) * (Strain(0) / (0.5 * Tult(0) / Gmod(0))) ^ mExp(0)
                 Tmob(0) = Math.Min(Tult(0), Tmob(0))
+                If Double.IsNaN(Tmob(0)) Then Tmob(0) = 0
             Catch ex As Exception
                 Tmob(0) = 0
             End Try
@@ -162,7 +163,7 @@ Partial Module MOD_DeepCalculator
                 For i = 1 To nF
                     ' Each segment shortens elastically under the load above it, so displacement
                     ' falls with depth along the bond.
-                    dElong = Load(i - 1) * dL * 12 / EA_seg
+                    dElong = Load(i - 1) * dL * ConvLD / EA_seg
                     Disp(i) = Disp(i - 1) - dElong
                     ' Once displacement reaches zero or below, deeper points keep their previous
                     ' friction and load.
@@ -172,6 +173,7 @@ Partial Module MOD_DeepCalculator
                                 Strain(i) = Disp(i) / (Dia(i) * StrainBase)
                                 Tmob(i) = nFac(i) * Tult(i) * (Strain(i) / (0.5 * Tult(i) / Gmod(i))) ^ mExp(i)
                                 Tmob(i) = Math.Min(Tult(i), Tmob(i))
+                                If Double.IsNaN(Tmob(i)) Then Tmob(i) = 0
                                 Load(i) = Load(i - 1) - Math.PI * (Tmob(i) * Dia(i) + Tmob(i - 1) * Dia(i - 1)) * dL
                                 Load(i) = Math.Max(Load(i), 0)
                             Catch ex As Exception
@@ -181,7 +183,7 @@ Partial Module MOD_DeepCalculator
                             Exit For
                         Case Is < 0
                             Try
-                                Load(i - 1) = Load(i - 1) * (Disp(i - 1) - Math.Abs(Disp(i)) / Disp(i - 1))
+                                Load(i - 1) = Load(i - 1) * ((Disp(i - 1) - Math.Abs(Disp(i))) / Disp(i - 1))
                             Catch ex As Exception
                                 Load(i - 1) = Load(i - 1)
                             End Try
@@ -241,6 +243,7 @@ Partial Module MOD_DeepCalculator
                 Try
                     Tmob(0) = nFac(0) * Tult(0) * (Strain(0) / (0.5 * Tult(0) / Gmod(0))) ^ mExp(0)
                     Tmob(0) = Math.Min(Tult(0), Tmob(0))
+                    If Double.IsNaN(Tmob(0)) Then Tmob(0) = 0
                 Catch ex As Exception
                     Tmob(0) = 0
                 End Try
