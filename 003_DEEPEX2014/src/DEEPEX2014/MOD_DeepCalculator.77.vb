@@ -158,7 +158,7 @@ Partial Module MOD_DeepCalculator
 
                         u = LayerAt_XYZ(MyN, X(B), Z(B), MyST, MyBB1, myW, DS, False, P3.Soils, P3)
                         If u >= 0 Then
-                            SVm(B) = Ko(0) * MyBB1.MyLayers(u).Ko
+                            SVm(B) = Ko(B) * MyBB1.MyLayers(u).Ko
                         Else
                             SVm(B) = 0
                         End If
@@ -211,6 +211,10 @@ Partial Module MOD_DeepCalculator
             u = LayerAt_XYZ(MyN, X(b), Z(b), MyST, MyBB1, myW, DS, False, P3.Soils, P3)
             If u >= 0 Then
                 FR(b) = MyS.Bond
+                If TBsection.Type = 3 Or TBsection.Type = 4 Then
+                    'construction joints or continous wall
+                    FR(b) = MyS.BondConcreteWalls
+                End If
             Else
                 FR(b) = 0
             End If
