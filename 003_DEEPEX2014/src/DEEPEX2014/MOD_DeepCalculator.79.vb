@@ -293,11 +293,13 @@ Partial Module MOD_DeepCalculator
         s = "Notes: N/C= Not Calculated"
         If SPgone > 0 Then
             s &= vbCrLf
-            s &= "Warning: Above Results do not include " & Math.Round((SPgone * 100) / (m), 1) & "% Model Failure" & vbCrLf
+            s &= "Warning: Above Results do not include " & Math.Round((SPgone * 100) / (m + 1), 1) & "% Model Failure" & vbCrLf
             s &= "Where results could not be obtained."
         End If
         ' The note goes below the table: 13 rows × 20 + 30 puts it 290 units below MyYo.
         g.DrawString(s, myfont, mybrush, MyXo, MyYo + (MyStatRES.GetUpperBound(1) + 1) * 20 + 30)
+        myfont.Dispose()
+        mybrush.Dispose()
     End Sub
     ''' <summary>
     ''' Same summary as above, but for the single stage at index MyN. Units come from the project's
@@ -307,7 +309,7 @@ Partial Module MOD_DeepCalculator
         Dim i As Integer, k As Integer, m As Integer
         Dim myfont As New Font("Arial", 10, FontStyle.Regular)
         Dim mybrush As New SolidBrush(Color.Black)
-        ' m and the failure count still come from stage 0, so stage MyN must have at least as many
+        ' m still comes from stage 0, so stage MyN must have at least as many
         ' STAT entries as stage 0.
         m = ST(0).STAT.GetUpperBound(0)
         Dim Dmax As Double = 0, Dmin As Double = 0, DmaxAVG As Double = 0, DminAVG As Double = 0, DmaxC As Double = 0, DminC As Double = 0
@@ -318,9 +320,8 @@ Partial Module MOD_DeepCalculator
         Dim Valid_STAT As Integer = 0, SPgone As Integer = 0
         If DS.UseSprings Then
             For i = 0 To m
-                ' The warning percentage is built from stage 0's failures even when MyN points to
-                ' another stage.
-                If ST(0).STAT(i).SpringHasFailed = True Then SPgone += 1
+                ' The warning percentage is built from the failures of stage MyN.
+                If ST(MyN).STAT(i).SpringHasFailed = True Then SPgone += 1
             Next
         End If
         Dim FSpassMin As Double = 1000, FSrotMin As Double = 1000, FSembedMin As Double = 1000, FSslopeMin As Double = 1000, FSbasalMin As Double = 1000
@@ -548,11 +549,13 @@ Partial Module MOD_DeepCalculator
         s = "Notes: N/C= Not Calculated"
         If SPgone > 0 Then
             s &= vbCrLf
-            s &= "Warning: Above Results do not include " & Math.Round((SPgone * 100) / (m), 1) & "% Model Failure" & vbCrLf
+            s &= "Warning: Above Results do not include " & Math.Round((SPgone * 100) / (m + 1), 1) & "% Model Failure" & vbCrLf
             s &= "Where results could not be obtained."
         End If
         ' Same placement as the all-stages note: 13 rows × 20 + 30 = 290 below MyYo.
         g.DrawString(s, myfont, mybrush, MyXo, MyYo + (MyStatRES.GetUpperBound(1) + 1) * 20 + 30)
+        myfont.Dispose()
+        mybrush.Dispose()
 
     End Sub
 
