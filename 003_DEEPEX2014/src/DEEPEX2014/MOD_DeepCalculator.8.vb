@@ -138,7 +138,7 @@ Partial Module MOD_DeepCalculator
         Dim Pp_ As Object = SoilForceOnWallSide(MyW, MyN, 0, MyW.Nd(), True, R_Side, False, 0)
 
         '''''direct the traingle wedge load computations
-        If R_Side = -1 Then
+        If R_Side <= 0 Then
 
             Dim RRSV As Double, TallestElevation2 As Double, ii2 As Integer
 
@@ -161,7 +161,7 @@ Partial Module MOD_DeepCalculator
                                         , MyST.SurfaceL(MyST.SurfaceL.GetUpperBound(0)).X _
                                         , TallestElevation _
                                         , MyST.WallTopActive _
-                                        , 0.25, DS, Lz, SVE1, Winst, WTRight, MyB, MySoils, tempUserCode, UseCustomLineMode, MyST, P3)
+                                        , 0.25, DS, Lz, SVE1, Winst, WTLeft, MyB, MySoils, tempUserCode, UseCustomLineMode, MyST, P3)
             End If
 
             ' A flat two-point surface at the ground elevation at the wall, spanning the x range
@@ -590,7 +590,7 @@ Check_Again:
                 End If
             Next ii
 
-            X_MIN = 0
+            X_MIN = RpassAll.IndexOf(MIND)
             halfR = X_MIN + 1
             For ii = halfR To RpassAll.Count - 1
                 If RpassAll(ii) >= 0 And MIND > RpassAll(ii) Then
