@@ -234,8 +234,8 @@ Partial Module MOD_DeepCalculator
                 DS.ReqWall_IsDetermined(nDesign) = False
 
             Else
-                ReDim DS.ReqWall_IsDetermined(0)
-                ReDim DS.ReqWall(0)
+                ReDim DS.ReqWall_IsDetermined(DS.GetNumberOfWalls)
+                ReDim DS.ReqWall(DS.GetNumberOfWalls)
                 DS.ReqWall_IsDetermined(0) = False
             End If
             If DS.UseSprings = True Then PARATIE_CLAY_FcvFpeakLimit(P3.Borings(DS.BoringIndex), P3.Soils)
@@ -971,7 +971,6 @@ NoWalesPile:
                 ' SCODEnum index. Before jumping back, node counts (spring mode) and working soils
                 ' are reset, so each code starts from the same model.
                 If ColNUMcurrent < SCODEnum.Count - 1 Then 'FOR UP TO CURRENT STAGE
-                    ColNUMcurrent += 1
 
                     If DS.UseSprings = True Then
                         For i55 = 0 To DS.GetNumberOfWalls
