@@ -166,7 +166,7 @@ GDSF:
             If DS.Staging(Windex).MyWall.UseRT_Wall Then Call Place_RT_Wal_SoilP(0, P3.Borings(DS.BoringIndex), DS.Staging(Windex).S(0), DS.Staging(Windex).MyWall, DS.Staging(Windex).RT_Wal, tempSoils, tempUserCode, DS.ProjectInfo.UnitSystem, DS, DS.UseCustomLineMode, P3)
 
 
-            ' Any exception from the soil change commands is ignored and the analysis continues.
+            ' Any exception from the soil change commands is passed on to the caller.
             Try
                 If (DS.Soil_Changes.Count - 1 >= 0) Then
                     Calc_Message = "Updating wall " & Windex & " change soil property commands"
@@ -179,6 +179,7 @@ GDSF:
                     Call MODIFY_WALLsprings_Change(Windex, DS.Staging(Windex).Wres, DS.Soil_Changes, DS.Staging(Windex).S, DS.ProjectInfo.UnitSystem, tempSoils, DS.ProjectInfo, P3.Soils)
                 End If
             Catch ex As Exception
+                Throw
             End Try
 
             ' Stage 0 springs are set at rest and reset once, before the stage loop, not per
