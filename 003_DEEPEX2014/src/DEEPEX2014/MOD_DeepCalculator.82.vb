@@ -142,16 +142,25 @@ Partial Module MOD_DeepCalculator
                     Temp2(i) = MyW.QpresJ(i, MyN)
                 Next
 
-                For i As Integer = 0 To Surcharges.Count - 1
+                Try
+                    For i As Integer = 0 To Surcharges.Count - 1
 
-                    ' Strips with zero load at both ends are skipped, since they would add no
-                    ' pressure.
-                    If Surcharges(i).Qz(0, MyN) <> 0 Or Surcharges(i).Qz(1, MyN) <> 0 Then
-                        ' In this mode a freshly reset soil code and soil case 0 are used, not the
-                        ' caller's code and case.
-                        Call Calculate_StripSurcharge(MyN, MyW, ST, Windex, DS, tempCode, 0, EchoString, DR_Side, UseStandardFactorB, StandardFactor, False, False, False, False, ExtendedSurcharges, OptUseDistributionApproach, MyB, MySoils, DS.Staging(Windex).MyWall, Surcharges(i), i, 1.0#, MyScratch, P3)
-                    End If
-                Next
+                        ' Strips with zero load at both ends are skipped, since they would add no
+                        ' pressure.
+                        If Surcharges(i).Qz(0, MyN) <> 0 Or Surcharges(i).Qz(1, MyN) <> 0 Then
+                            ' In this mode a freshly reset soil code and soil case 0 are used, not the
+                            ' caller's code and case.
+                            Call Calculate_StripSurcharge(MyN, MyW, ST, Windex, DS, tempCode, 0, EchoString, DR_Side, UseStandardFactorB, StandardFactor, False, False, False, False, ExtendedSurcharges, OptUseDistributionApproach, MyB, MySoils, DS.Staging(Windex).MyWall, Surcharges(i), i, 1.0#, MyScratch, P3)
+                        End If
+                    Next
+                Catch ex As Exception
+                    ' Restore the surcharge pressures from the snapshot before passing the error on.
+                    For i As Integer = 0 To MyW.Nd
+                        MyW.QpresI(i, MyN) = Temp1(i)
+                        MyW.QpresJ(i, MyN) = Temp2(i)
+                    Next
+                    Throw
+                End Try
                 Dim Temp3(), Temp4() As Double
                 ReDim Temp3(MyW.Nd)
                 ReDim Temp4(MyW.Nd)
