@@ -126,7 +126,7 @@ Partial Module MOD_DeepCalculator
             F_EQ_Low = 1
             F_LPfavor_Low = 1
             F_LVfavor_Low = 1
-            tempUserCode.S(0).F_HYDgDST = 1
+            F_HY = 1
 
 
             'update soil factors from original code, if Resisting Side
@@ -142,6 +142,7 @@ Partial Module MOD_DeepCalculator
                 F_EQ_Low = SoilCodes.ElementAt(MyST.SoilCode_Index).S(MyST.SoilCode_Case).F_EQ
                 F_LPfavor_Low = SoilCodes.ElementAt(MyST.SoilCode_Index).S(MyST.SoilCode_Case).F_LPfavor
                 F_LVfavor_Low = SoilCodes.ElementAt(MyST.SoilCode_Index).S(MyST.SoilCode_Case).F_LVfavor
+                F_HY = SoilCodes.ElementAt(MyST.SoilCode_Index).S(MyST.SoilCode_Case).F_HYDgDST
                 tempUserCode.ConsequenceFactors = MOD_SoilCodes.ConsequenceFactor.CloneList(SoilCodes.ElementAt(MyST.SoilCode_Index).ConsequenceFactors)
                 StageWithDrivingMultiCodesB = True
             ElseIf MyST.UseMultipleCodes = True Then
@@ -152,6 +153,7 @@ Partial Module MOD_DeepCalculator
                 F_EQ_Low = tempUserCode.S(0).F_EQ
                 F_LPfavor_Low = tempUserCode.S(0).F_LPfavor
                 F_LVfavor_Low = tempUserCode.S(0).F_LVfavor
+                F_HY = tempUserCode.S(0).F_HYDgDST
                 StageSupportNo = 0
                 StageWithDrivingMultiCodesB = True
             End If
@@ -166,6 +168,7 @@ Partial Module MOD_DeepCalculator
             tempUserCode.S(0).F_EQ = F_EQ_Low  ' some codes assume a reduction factor for favor matetrial
             tempUserCode.S(0).F_LPfavor = F_LPfavor_Low
             tempUserCode.S(0).F_LVfavor = F_LVfavor_Low
+            tempUserCode.S(0).F_HYDgDST = F_HY
 
             '********************************************************************
             'Establish main soil case in the design approach or LRF combined soil code
@@ -676,6 +679,8 @@ Partial Module MOD_DeepCalculator
                         Msg1 = "Completed Conventional analysis, Left wall, Stage No. " & MyN.ToString & ", name: " & MyST.Name & vbCrLf
                     ElseIf Windex = 1 Then
                         Msg1 = "Completed Conventional analysis, Right wall, Stage No. " & MyN.ToString & ", name: " & MyST.Name & vbCrLf
+                    Else
+                        Msg1 = "Completed Conventional analysis, wall " & Windex & "  Stage No. " & MyN.ToString & ", name: " & MyST.Name & vbCrLf
                     End If
                 End If
                 If MyScratch IsNot Nothing Then
