@@ -207,7 +207,7 @@ Partial Module MOD_DeepCalculator
                     ImpactWindex1(i) = WindexR
 
                     CalculateStage(i, DS.Staging(WindexL).Wres, DS.Staging(WindexL).S(i), DS.Supports, DS.Water(WindexL, i), P3.Borings(DS.BoringIndex), tempInfo, d1, tempSoils, tempUserCode, DS, TXT_Up, _
-                    WindexR, DSindex, TXT_MSG, PBAR, PBARbase, UseCustomLineMode, MyFRM, OptRecalcWaterAndSoilStressesB, DS.OptUseDistributionSurchargeApproachLEM, DS.Staging(WindexL).MyWall, DS.GetWallSection(WindexL, P3), MyScratch, P3)
+                    WindexR, DSindex, TXT_MSG, PBAR, PBARbase, UseCustomLineMode, MyFRM, OptRecalcWaterAndSoilStressesB, OptUseDistributionAngle, DS.Staging(WindexL).MyWall, DS.GetWallSection(WindexL, P3), MyScratch, P3)
 
                     If DS.Staging(WindexL).S(i).UseMultipleCodes Then
                         If DS.UseSprings Then
