@@ -195,14 +195,14 @@ Partial Module MOD_DeepCalculator
                 Else
                     Dim IZRND = Find_iAtEL(DS.WallResult(DS.Supports(item).WallIndex).RES.EL, DS.Supports(item).Z)
 
-                    Fh_line = MyW.SpLJ(IZRND).Fr(MyN)
+                    Fh_line = DS.WallResult(DS.Supports(item).WallIndex).SpLJ(IZRND).Fr(MyN)
                     'use the correct wall
 
                     Call MSE_SetSupportKoV1svb(DS.WallResult(DS.Supports(item).WallIndex), MyN, DS.Supports(item), IZRND, Sigv_Addii, FsigV_correctedAtI, KO_correctedatI, DS.ProjectInfo, MyXML)
 
                     If iJACKY <= 0 Then
                         Kev_corrected = DS.WallResult(DS.Supports(item).WallIndex).BL(IZRND)
-                        sig_h_soil = DS.Staging(DS.Supports(item).WallIndex).S(MyN).SurfaceL(DS.Staging(Windex).S(MyN).SurfaceL.GetUpperBound(0)).X
+                        sig_h_soil = DS.Staging(DS.Supports(item).WallIndex).S(MyN).SurfaceL(DS.Staging(DS.Supports(item).WallIndex).S(MyN).SurfaceL.GetUpperBound(0)).X
                     Else
                         Kev_corrected = DS.WallResult(DS.Supports(item).WallIndex).BR(IZRND)
                         sig_h_soil = DS.Staging(DS.Supports(item).WallIndex).S(MyN).SurfaceR(0).X
@@ -297,7 +297,7 @@ Partial Module MOD_DeepCalculator
                     ' The arm is half the horizontal projection of the reinforcement.
                     MomentArm = (DS.Supports(item).Lfix + DS.Supports(item).Lfree) * Math.Abs(Math.Cos(RAD(DS.Supports(item).Angle))) / 2
                     Dim Y_water_edge As Double = Water_EL(MyN, sig_h_soil, DS, iWaterLayerEdge, DS.Staging(0).S(MyN))
-                    Dim U_edge As Double = Water_UatXYZ(MyN, DS, sig_h_soil, Y_water_edge, L2, DS.ProjectInfo)
+                    Dim U_edge As Double = Water_UatXYZ(MyN, DS, sig_h_soil, Y_water_edge, DS.Supports(item).Z, DS.ProjectInfo)
                     total_School_Stress = SVE(P3.Slabs, MyN, sig_h_soil, DS.Supports(item).Z, Y_water_edge, U_edge, MyB, True, DS.ProjectInfo.UnitSystem, SL, DS, True, DS.UseCustomLineMode, tempUserCode, True, P3)
                     MyXML.Add_SimpleEqual(Mod_Math.GREEK_Sigma, "v.edge", Math.Round(total_School_Stress, MyI.RoundF + 1), MyI.UnitS & " at edge of reinforcement")
                     MyXML.Add_SimpleEqual("Moment arm", "1", Math.Round(MomentArm, 3), MyI.UnitL)
@@ -324,10 +324,10 @@ Partial Module MOD_DeepCalculator
                         ' (sig_h_soil), taken at the slice midpoint. If the slice starts 2 from
                         ' the face: 2.25 × 0.5 × 100 = 112.5.
                         SummrateMUL += Math.Abs(sig_h_soil - 0.5 * (X_res2 + X_res)) * Math.Abs(X_res2 - X_res) * VeffS
-                        ' Moment of the triangular part, taken at its centroid one third of the
-                        ' slice past X_res2. In the same example: (2 + 0.5/3) × 0.25 × 10 ≈ 5.42.
+                        ' Moment of the triangular part, taken at its centroid two thirds of the
+                        ' slice past X_res2. In the same example: (2 + 2 × 0.5/3) × 0.25 × 10 ≈ 5.83.
                         ' Together with the rectangle this gives the moment of the trapezoid.
-                        SummrateMUL += Math.Abs(sig_h_soil - (X_res2 + (X_res - X_res2) / 3)) * Math.Abs(0.5 * (X_res2 - X_res)) * (Veff3 - VeffS)
+                        SummrateMUL += Math.Abs(sig_h_soil - (X_res2 + 2 * (X_res - X_res2) / 3)) * Math.Abs(0.5 * (X_res2 - X_res)) * (Veff3 - VeffS)
                         SUMV += dF_slice
                         X_res2 = X_res
                         VeffS = Veff3
@@ -561,6 +561,7 @@ Partial Module MOD_DeepCalculator
                         MyXML.Add_SimpleEqual("t", "base", Math.Round(Pass_base_resist, MyI.RoundF + 1), MyI.UnitF & " base direct resistance (soil)")
                         If tempUserCode.S(0).F_Sliding > 0 And Not tempUserCode.S(0).F_Sliding = 1 Then
                             MyXML.Add_SimpleEqual("FS", "sliding", Math.Round(tempUserCode.S(0).F_Sliding, 3), " sliding safety factor")
+                            Pass_base_resist = Pass_base_resist / tempUserCode.S(0).F_Sliding
                             MyXML.Add_FractionSimple("t", "base", "t", "base", "FS", "sliding", Math.Round(Pass_base_resist, MyI.RoundF + 1), " adjusted by MSE sliding")
                         End If
                         ' Sliding factor is base resistance over driving force. A base resistance
@@ -653,7 +654,7 @@ Partial Module MOD_DeepCalculator
                             ' The batter factor is found only for inclined walls; otherwise it
                             ' stays 1 and zb is left unscaled. For example, (0.30 / 0.333)^0.4 ≈
                             ' 0.959.
-                            OVERBATTER_FACTOR_PRESSURE = (Kah_average / Kah_allen) ^ 0.4
+                            OVERBATTER_FACTOR_PRESSURE = (Ka_main / Kah_allen) ^ 0.4
                             MyXML.Add_FractionSimple(Mod_Math.GREEK_PHI, "fb", "", "K", "a.rankine", "", "", "K", "abh", "", "0.4", Math.Round(OVERBATTER_FACTOR_PRESSURE, 3), " batter face factor")
                         End If
                         Dim hbyZ_depth_with_Batter As Double = MSE_Zb(MyI, L3, MyXML)
@@ -733,7 +734,7 @@ Partial Module MOD_DeepCalculator
                         MyXML.Add_OneParameterMergeTwoParameterFractionWithExponent(GREEK_PHI, "fs", "0.57", "", "", "s.global F", "f", "p", "atm", Math.Round(HYSTERESIS_FACTOR, 3), " per Allen 2018", "0.15")
 
                         'incorporate ratio of stiffness here
-                        Dim stiff_critcalots_localots As Double = 1
+                        Dim stiff_critcalots_localots As Double = periodic_addition_factor
                         Tyunspaced = MSE_Tmax_StiffnessSimpleExtended(Pv, Sigv_average, DT_max_range, Kah_average,
                                                                       stiff_critcalots_localots, Pg,
                                                                       REF_WALL_HEIGHT, L3, MyXML, OVERBATTER_FACTOR_PRESSURE, Clocol, HYSTERESIS_FACTOR)
@@ -920,7 +921,7 @@ Partial Module MOD_DeepCalculator
                 ' Intersection lengths are stored only for layers on the analysed wall.
                 If DS.Supports(iSSP).WallIndex = Windex Then  'only do this for the wall in question
                     Dim YI = ST.GetSurfaceELleft
-                    If iJACKY = 1 Then L2 = ST.GetSurfaceELright
+                    If iJACKY = 1 Then YI = ST.GetSurfaceELright
                     Dim m = YI - DS.Supports(iSSP).Z   'z upto the top ..
                     ' −1 marks that no intersection was found.
                     Dim Lintersect As Double = -1
