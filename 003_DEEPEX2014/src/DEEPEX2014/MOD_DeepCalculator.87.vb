@@ -98,6 +98,7 @@ Partial Module MOD_DeepCalculator
                 End If
 
                 Dim trib As Double = MyW.RES.EL(iELt) - MyW.RES.EL(iELb)
+                iELt = iELb
                 Dim j As Double = MSE_Stiffness(DS.Supports(ISP0), P3, MyXML, ISP0)
                 ' A zero tributary height gives an infinite local stiffness, so no two boundaries
                 ' may fall on the same result elevation.
@@ -175,7 +176,7 @@ Partial Module MOD_DeepCalculator
         ''' </summary>
         Public Shared Function MSE_DTmax_AllenDiagramGeosynthetics(ByRef zByH As Double, ByRef MyXML As MyXML_Result) As Double
             If zByH < 0.3 Then
-                Dim MSE_FinalTmax As Double = Find_VALinBetweenX(zByH, 0, 0.2, 1, 0.3)
+                Dim MSE_FinalTmax As Double = Find_VALinBetweenX(zByH, 0, 0.2, 0.3, 1)
                 MyXML.Add_SimpleEqual("D", "tmax", "0.2 + 0.75 *[(z+s)/(h+s)]/0.3=" & Math.Round(MSE_FinalTmax, 3), " from original Allen original diagrams for geogrids-geotextiles z+s/h+s smaller than 0.3")
                 Return MSE_FinalTmax
             ElseIf zByH > 0.8 Then
@@ -195,7 +196,7 @@ Partial Module MOD_DeepCalculator
         ''' </summary>
         Public Shared Function MSE_DTmax_AllenDiagramSteelStrips(ByRef zByH As Double, ByRef MyXML As MyXML_Result) As Double
             If zByH < 0.7 Then
-                Dim MSE_FinalTmax As Double = Find_VALinBetweenX(zByH, 0, 0.2, 1, 0.7)
+                Dim MSE_FinalTmax As Double = Find_VALinBetweenX(zByH, 0, 0.2, 0.7, 1)
                 MyXML.Add_SimpleEqual("D", "tmax", "0.2 + 0.8 *[(z+s)/(h+s)]/0.7=" & Math.Round(MSE_FinalTmax, 3), " from original Allen original diagrams for steel reinf z+s/h+s smaller than 0.7")
                 Return MSE_FinalTmax
             ElseIf zByH > 0.9 Then
