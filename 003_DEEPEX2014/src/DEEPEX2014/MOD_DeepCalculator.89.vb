@@ -131,11 +131,11 @@ Partial Module MOD_DeepCalculator
 
                 If yT < r.yp(iINT) Then
                     'INTERMEDIATE ELEVATION
-                    val(iINT, MyN) = Find_VALinBetweenX(yb, r.yp(iINT + 1), val(iINT + 1, MyN), r.yp(iINT), val(iINT, MyN))
+                    val(iINT, MyN) = Find_VALinBetweenX(yT, r.yp(iINT + 1), val(iINT + 1, MyN), r.yp(iINT), val(iINT, MyN))
                     r.yp(iINT) = yT
-                ElseIf yT > r.yp(iINT) Then
+                ElseIf iINT > 0 AndAlso yT > r.yp(iINT) Then
                     'INTERMEDIATE ELEVATION
-                    val(iINT - 1, MyN) = Find_VALinBetweenX(yb, r.yp(iINT), val(iINT, MyN), r.yp(iINT - 1), val(iINT - 1, MyN))
+                    val(iINT - 1, MyN) = Find_VALinBetweenX(yT, r.yp(iINT), val(iINT, MyN), r.yp(iINT - 1), val(iINT - 1, MyN))
                     ' The point above iINT becomes the new top, and iINT is stepped back so the
                     ' first segment starts from it.
                     r.yp(iINT - 1) = yT
@@ -293,7 +293,7 @@ Partial Module MOD_DeepCalculator
             If x >= x0 And x <= xDn Then
                 'point is within footing with FL 
                 'find bottom  Base line
-                If Find_VALatX(Rbase.xp, Rbase.yp, z, zb, 0) Then
+                If Find_VALatX(Rbase.xp, Rbase.yp, x, zb, 0) Then
                     If z >= zb Then
                         Return True
                     Else
@@ -302,7 +302,7 @@ Partial Module MOD_DeepCalculator
                 End If
             Else
                 'find back line
-                If Find_VALatX(Rback.xp, Rback.yp, z, zt, 0) Then
+                If Find_VALatX(Rback.xp, Rback.yp, x, zt, 0) Then
                     If z >= zt Then
                         Return True
                     Else
