@@ -40,7 +40,7 @@ Partial Module MOD_DeepCalculator
             For i As Integer = iactiveStart1 To MyW.Nd
                 jmax1 = 2 * (Rps(i) - Rps(i - 1)) / (MyW.RES.EL(i - 1) - MyW.RES.EL(i)) - MyW.SpLJ(i - 1).Sa(MyN)
                 If jmax1 > 0 Then
-                    MyW.SpLI(i).Sp(MyN) = jmax1
+                    MyW.SpLI(i).Sa(MyN) = jmax1
                     AdjustJsoilSpringActivePressureFromI(MyW.SpLI(i), MyN, MyW.SpLJ(i), tempKPI(i), tempKPJ(i))
                 End If
             Next
@@ -344,6 +344,10 @@ cont:
                 MyW.SpRI(i).R(MyN) = MyW.SpRI(i).Sp(MyN)
                 MyW.SpRJ(i).R(MyN) = MyW.SpRJ(i).Sp(MyN)
             Next
+            Dim i1 As Integer = MyW.Nd
+            MyW.SpRJ(MyW.Nd).Sp(MyN) = 0
+            MyW.SpRI(i1).R(MyN) = MyW.SpRI(i1).Sp(MyN)
+            MyW.SpRJ(i1).R(MyN) = MyW.SpRI(i1).Sp(MyN)
         End If
     End Sub
     Public Sub PassiveP_Slope_AdjustSoilPressuresNetMethod(ByRef MyN As Integer, ByRef MyW As WallResults, ByRef R_Side As Integer, ByRef RPS() As Double, ByRef RPSF() As Double)
@@ -450,7 +454,7 @@ cont:
                         sfs = MyW.SvR(i, MyN) - MyW.SvR(i - 1, MyN)
                         sp = Rankine_Kp(MyW.SpRI(i).Fr(MyN), True)
                         spj = MyW.SpRJ(i - 1).Sp(MyN) + sfs * sp
-                        If MyW.SpRJ(i).Sp(MyN) > sp * Flimit Then
+                        If MyW.SpRJ(i).Sp(MyN) > spj * Flimit Then
                             MyW.SpRJ(i).Sp(MyN) = Find_VALinBetweenX(MyW.RES.EL(i), MyW.RES.EL(i - 1), MyW.SpRJ(i - 1).Sp(MyN), MyW.RES.EL(i + 1), MyW.SpRI(i + 1).Sp(MyN))
                             MyW.SpRI(i).Sp(MyN) = MyW.SpRJ(i).Sp(MyN)
                         End If
@@ -464,7 +468,7 @@ cont:
                         sfs = MyW.SvL(i, MyN) - MyW.SvL(i - 1, MyN)
                         sp = Rankine_Kp(MyW.SpLI(i).Fr(MyN), True)
                         spj = MyW.SpLJ(i - 1).Sp(MyN) + sfs * sp
-                        If MyW.SpLJ(i).Sp(MyN) > sp * Flimit Then
+                        If MyW.SpLJ(i).Sp(MyN) > spj * Flimit Then
                             MyW.SpLJ(i).Sp(MyN) = Find_VALinBetweenX(MyW.RES.EL(i), MyW.RES.EL(i - 1), MyW.SpLJ(i - 1).Sp(MyN), MyW.RES.EL(i + 1), MyW.SpLI(i + 1).Sp(MyN))
                             MyW.SpLI(i).Sp(MyN) = MyW.SpLJ(i).Sp(MyN)
                         End If
