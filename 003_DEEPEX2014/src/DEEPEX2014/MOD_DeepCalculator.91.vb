@@ -83,6 +83,10 @@ Partial Module MOD_DeepCalculator
                 Next
             End If
 
+            Dim LfixBackup As New List(Of Double)
+            For Each SptIndex As Integer In indexList
+                LfixBackup.Add(DS.Supports(SptIndex).Lfix)
+            Next
             For val As Double = InitReinfLength To MaxReinfLength Step incrementalDistance
                 'shift soil zones that are intersected by reinforcement
                 For Each SptIndex As Integer In indexList
@@ -194,15 +198,19 @@ Partial Module MOD_DeepCalculator
                 End If
             Next
             'If reach this point revert soil zones and surcharges to original geometry
+            For i As Integer = 0 To indexList.Count - 1
+                DS.Supports(indexList(i)).Lfix = LfixBackup(i)
+            Next
             If Not intersectedSoilZoneList Is Nothing Then
-                ' Zones and surcharges are restored from the clones, but every support keeps the
-                ' last Lfix tried.
+                ' Zones and surcharges are restored from the clones, and every support gets back
+                ' its original Lfix.
                 For i As Integer = 0 To SoilZoneBackup.Count - 1
                     DS.SoilZones(intersectedSoilZoneList(i)) = SoilZoneBackup(i).Clone
                 Next
                 If Not SurchargeAtCrest Is Nothing Then
                     For i As Integer = 0 To SurchargeAtCrest.Count - 1
-                        SurchargeAtCrest(i) = SurchargeBackup(i).Clone
+                        SurchargeAtCrest(i).X1 = SurchargeBackup(i).X1
+                        SurchargeAtCrest(i).X2 = SurchargeBackup(i).X2
                     Next
                 End If
             End If
@@ -333,7 +341,7 @@ Partial Module MOD_DeepCalculator
                                     If perpendicularAngle <= 0 Or Double.IsNaN(perpendicularAngle) Then sz3D = False 'no contribution to curve
                                 Else
                                     perpendicularAngle = Math.Sin(FindAnglefromX(rt.x(i + 1), rt.y(i + 1), rt.x(i), rt.y(i)) + (0.5 * Math.PI))
-                                    If perpendicularAngle >= 0 Or Double.IsNaN(perpendicularAngle) Then sz3D = False 'no contribution to curve
+                                    If perpendicularAngle <= 0 Or Double.IsNaN(perpendicularAngle) Then sz3D = False 'no contribution to curve
                                 End If
                             End If
 
@@ -498,13 +506,12 @@ Partial Module MOD_DeepCalculator
                         Dim x2 As Double = train.x - (train.T.w / 2)
                         Dim z2 As Double = train.z
 
-                        ' These minimum distances and indexes are not reset per segment result, so
-                        ' they carry across every result of the tunnel.
-                        Dim minDist1 As Double = 100000000.0
-                        Dim minDist2 As Double = 100000000.0
-                        Dim closeIndex1 As Integer
-                        Dim closeIndex2 As Integer
+                        ' These minimum distances and indexes are reset for each segment result.
                         For Each result As TunnelSegmentResults In T.TunnelResults
+                            Dim minDist1 As Double = 100000000.0
+                            Dim minDist2 As Double = 100000000.0
+                            Dim closeIndex1 As Integer = 0
+                            Dim closeIndex2 As Integer = 0
                             Dim len As Integer = result.x.GetUpperBound(0)
                             For i As Integer = 0 To len
                                 Dim dist As Double = Math.Sqrt((x1 - result.x(i)) ^ 2 + (z1 - result.y(i)) ^ 2)
