@@ -87,8 +87,8 @@ Partial Module MOD_DeepCalculator
                 ' Calculate the unsaturated line at each residual point
                 For i As Integer = 0 To residual.Count - 1
                     Dim xResidual As Double = residual(i).X
-                    Dim pt As Object = CalculateUnsatAtPoint(xResidual, groundPointsSorted, residual, DS, MyN, MySoils, tempUserCode, P3, unsatSettings, result, gw)
-                    If pt IsNot Nothing Then result.SWCCline.Add(pt)
+                    Dim pt As PointF? = CalculateUnsatAtPoint(xResidual, groundPointsSorted, residual, DS, MyN, MySoils, tempUserCode, P3, unsatSettings, result, gw)
+                    If pt.HasValue Then result.SWCCline.Add(pt.Value)
                 Next
 
                 ' Walk back from the last residual point, each x value is the previous point less the deltaX
@@ -101,8 +101,8 @@ Partial Module MOD_DeepCalculator
                 For i As Integer = residual.Count - 2 To 0 Step -1
                     x -= deltaX
                     While x > residual(i).X
-                        Dim pt As Object = CalculateUnsatAtPoint(x, groundPointsSorted, residual, DS, MyN, MySoils, tempUserCode, P3, unsatSettings, result, gw)
-                        If pt IsNot Nothing Then result.SWCCline.Insert(i + 1, pt)
+                        Dim pt As PointF? = CalculateUnsatAtPoint(x, groundPointsSorted, residual, DS, MyN, MySoils, tempUserCode, P3, unsatSettings, result, gw)
+                        If pt.HasValue Then result.SWCCline.Insert(i + 1, pt.Value)
                         x -= deltaX
                     End While
                     ' Restarting from residual(i).X makes each segment step back from its own
@@ -193,9 +193,10 @@ Partial Module MOD_DeepCalculator
                 Dim xStartResidual As Double = residual(i).X
                 Dim xEndResidual As Double = residual(i + 1).X
 
-                CalculateUnsatAtPoint(xStartResidual,
+                Dim ptStart As PointF? = CalculateUnsatAtPoint(xStartResidual,
                                       groundPointsSorted,
                                       residual, DS, MyN, MySoils, tempUserCode, P3, unsatSettings, result, gw)
+                If ptStart.HasValue Then result.SWCCline.Add(ptStart.Value)
 
                 ' The x0 value is the first residual point plus the deltaX
                 Dim x As Double = residual(i).X + deltaX
@@ -204,24 +205,27 @@ Partial Module MOD_DeepCalculator
                 ' segment's start, or by the block below for the final segment. With residual X of
                 ' 0 and 12 and a step of 5, x = 0, 5, 10 and then 12.
                 While x < xEndResidual
-                    CalculateUnsatAtPoint(x, groundPointsSorted, residual, DS, MyN, MySoils, tempUserCode, P3, unsatSettings, result, gw)
+                    Dim pt As PointF? = CalculateUnsatAtPoint(x, groundPointsSorted, residual, DS, MyN, MySoils, tempUserCode, P3, unsatSettings, result, gw)
+                    If pt.HasValue Then result.SWCCline.Add(pt.Value)
                     x += deltaX
                 End While
 
                 ' Are we at the last element in the residual list, and there are no more points to process?
                 If i = residual.Count - 2 Then
                     ' Include the last point in the list
-                    CalculateUnsatAtPoint(residual(i + 1).X,
+                    Dim ptEnd As PointF? = CalculateUnsatAtPoint(residual(i + 1).X,
                                           groundPointsSorted,
                                           residual, DS, MyN, MySoils, tempUserCode, P3, unsatSettings, result, gw)
+                    If ptEnd.HasValue Then result.SWCCline.Add(ptEnd.Value)
                 End If
             Next
 
             ' With one residual point the loop above does not run, so that point is handled here.
             If residual.Count = 1 Then
-                CalculateUnsatAtPoint(residual(0).X,
+                Dim ptSingle As PointF? = CalculateUnsatAtPoint(residual(0).X,
                                       groundPointsSorted,
                                       residual, DS, MyN, MySoils, tempUserCode, P3, unsatSettings, result, gw)
+                If ptSingle.HasValue Then result.SWCCline.Add(ptSingle.Value)
             End If
 
             ' Remove any existing results for this stage
@@ -234,7 +238,7 @@ Partial Module MOD_DeepCalculator
         End Sub
 
         ''' <summary>
-        ''' PointF is a structure, so the Nothing returned below is (0, 0). That happens when a
+        ''' The Nothing returned below is no point at all. That happens when a
         ''' lookup fails, when a call throws, or when the mode is neither SWCC nor UserDefined. When
         ''' water is at or above ground, the ground point is returned. A soil without unsaturated
         ''' parameters gives the water level.
@@ -249,7 +253,7 @@ Partial Module MOD_DeepCalculator
                             P3 As MOD_3D_Project.Project3D_Deep,
                             unsatSettings As MOD_UnsaturatedAnalysisSettings.UnsaturatedAnalysisSettings,
                             ByRef results As MOD_UnsaturatedAnalysisSettings.UnsaturatedResults,
-                            gw As Double) As PointF
+                            gw As Double) As PointF?
 
             ' find the groundElev and waterElev at x
             Dim groundElev, waterElev As Double
