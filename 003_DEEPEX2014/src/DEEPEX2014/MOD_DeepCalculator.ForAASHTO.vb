@@ -125,7 +125,7 @@ Partial Module MOD_DeepCalculator
             ResultText = prefactEV & "AASHTO Trapezoidal earth pressure distribution for one support is applied." & vbNewLine
             ResultText = ResultText & prefactEV & "Support elevation ELsp1: " & Top & vbNewLine
             MyXML.Add_SimpleText("AASHTO Trapezoidal earth pressure distribution for one supports is applied.")
-            MyXML.Add_SimpleEqual("Support elevation EL", "sp1", Math.Round(Top, 3), P3.GeneralInfo.UnitS)
+            MyXML.Add_SimpleEqual("Support elevation EL", "sp1", Math.Round(Top, 3), P3.GeneralInfo.UnitL)
         Else
             'No support is active above excavation level
             MyXML.Add_SimpleText("AASHTO Trapezoidal earth pressure distribution is assumed by user.")
@@ -549,13 +549,13 @@ Partial Module MOD_DeepCalculator
 
                 aUXcohesive = 1.3333333333333333
                 ResultText = prefactEV & "AASHTO Pressure multiplier for frictional soils kA= " & aUXcohesive
-                MyXML.Add_SimpleEqual("Multiplication factor on active forces m", "Ka.factor", Math.Round(ST.Drive_Ka_Mult, 3), " as deduced from Manual")
+                MyXML.Add_SimpleEqual("Multiplication factor on active forces m", "Ka.factor", Math.Round(aUXcohesive, 3), " as deduced from Manual")
 
                 If (NsIndex > 6) Then
 
                     'Average cohesive and frictional resistances above excavation
                     Select Case Daux
-                        Case Is < 0
+                        Case Is <= 0
                             SuAve = 0
                             AUXfrictional = 0
                             ' These averages cover rows s through NFLAG inclusive, one row more
