@@ -285,7 +285,7 @@ Partial Module MOD_DeepCommandCenter
 
                 If SOILTYPE = 1 Then
                     OutSoil.Su = xAtCumulativeDensityFunction(OutSoil.Su, STDevSU, RANGE_PER)
-                    OutSoil.Su = Math.Max(OutSoil.Su, OutSoil.Su / 3)
+                    OutSoil.Su = Math.Max(OutSoil.Su, 0)
                 End If
 
                 OutSoil.E = xAtCumulativeDensityFunction(OutSoil.E, StdevE, RANGE_PER)
