@@ -610,6 +610,8 @@ Partial Module MOD_DeepCommandCenter
                 MyAngle = 180.0
             End If
             MyY1 = MyY
+            MyX2 = MyX1 - Lfix * Cos(MyAngle * PI / 180.0)
+            MyY2 = MyY1
             AddNewStrutWithForm(P3, DS.Supports, MyX1, MyY1, MyX2, MyY2, EndFix, P3.Struts(0), DS_Index, WindexFake, WindxEnd, MyN, DS, DS_Index, LaunchForm)
 
         End Sub
