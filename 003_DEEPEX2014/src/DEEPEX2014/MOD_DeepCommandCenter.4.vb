@@ -455,6 +455,8 @@ Partial Module MOD_DeepCommandCenter
             End If
 
             Y1 = WaleElevation
+            X2 = X1 - LL * Math.Cos(Ang * Math.PI / 180)
+            Y2 = Y1 - LL * Math.Sin(Ang * Math.PI / 180)
             ' P3.Slabs(0) is the section passed in, and MyN becomes the start stage.
             AddNewFloorSlab(DS.Supports, X1, Y1, X2, Y2, LL, P3.Slabs(0), DS_Index, MyN, Wndx, WndxEnd, DS, P3)
 
@@ -516,11 +518,10 @@ Partial Module MOD_DeepCommandCenter
             ' if the slab angle is horizontal then do not change it
             If P3.DesignSections(nSectionCur).MyInfo.UnitSystem = 1 Then
                 ' English width is Bf / 12 to 3 decimals, so Bf 30 gives 2.5. Metric divides by
-                ' ConvLD, and Math.Round with no digits rounds to a whole number with ties to
-                ' even: 1.5 gives 2 and 2.5 also gives 2.
+                ' ConvLD, also rounded to 3 decimals.
                 MySPR(i).S = Math.Round(P3.Slabs(0).Bf / 12, 3)   ' slab width
             Else
-                MySPR(i).S = Math.Round(P3.Slabs(0).Bf / P3.GeneralInfo.ConvLD)  ' slab width
+                MySPR(i).S = Math.Round(P3.Slabs(0).Bf / P3.GeneralInfo.ConvLD, 3)  ' slab width
             End If
 
             ' Assign SLAB length as a Pinned-Pinned connection
@@ -820,7 +821,7 @@ Partial Module MOD_DeepCommandCenter
             Dim stepAbs As Double = Math.Abs(STEP_Z)
 
             For MyY = _base To _top Step stepAbs
-                MyX = MyX2
+                MyX = MyX1
                 ' Each layer's end sits Lfix·Sin(angRAD) below its own elevation. For example,
                 ' Lfix 10 and angRAD 0.1 give about 1.0 lower.
                 MyY2 = MyY - Lfix * Math.Sin(angRAD)
@@ -829,8 +830,8 @@ Partial Module MOD_DeepCommandCenter
                 If DS.Staging(MyWallIndex).MyWall.UseRT_Wall Then
                 End If
 
-                ' Only layers no higher than TOP_EL are added.
-                If MyY <= TOP_EL Then
+                ' Only layers no higher than the upper elevation are added.
+                If MyY <= _top Then
                     ' The nSectionCur argument is 0; AddNewMSEreinforcement takes the stage count
                     ' and units from DS.
                     Call AddNewMSEreinforcement(MySPR, MyX, MyY, MyX2, MyY2, Lfix, 0, MyWallIndex, MyWallIndexEnd, StageCur, DS, P3, TYP)
