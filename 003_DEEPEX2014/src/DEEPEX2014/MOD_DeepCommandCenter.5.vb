@@ -58,7 +58,7 @@ Partial Module MOD_DeepCommandCenter
                                 ' Lfree is 35% of the drop from the support to the second pick,
                                 ' rounded to whole units. Example: ssp.Z = 20, y(1) = 0 gives
                                 ' Lfree = 7.
-                                SetAsSupportGen.Lfree = Math.Round(0.35 * (ssp.Z - y(1)), 0)
+                                SetAsSupportGen.Lfree = Math.Round(0.35 * Math.Abs(ssp.Z - y(1)), 0)
                                 ' Lfix takes the rest of the drop, so Lfree + Lfix matches it.
                                 ' Example: 20 - 7 = 13.
                                 SetAsSupportGen.Lfix = Math.Round(Math.Abs(ssp.Z - y(1)) - SetAsSupportGen.Lfree, 0)
@@ -195,7 +195,7 @@ Partial Module MOD_DeepCommandCenter
                             IrebInd = DS.SteelCodeIndex
                         End If
                         P3.Tiebacks(J).Fmax = System.Math.Round(TiebackFmax(P3.Tiebacks(J), P3.GeneralInfo, SteelCodes(IrebInd).Rtb), 2)
-                        P3.Tiebacks(J).Fmax = System.Math.Round(TiebackFmax(P3.Tiebacks(J), P3.GeneralInfo, P3.Tiebacks(J).AllSTR), 2)
+                        P3.Tiebacks(J).Fall = System.Math.Round(TiebackFmax(P3.Tiebacks(J), P3.GeneralInfo, P3.Tiebacks(J).AllSTR), 2)
                         SetAsSupportGen.SectionIndex = J
                     End If
                 End If
@@ -260,6 +260,7 @@ Partial Module MOD_DeepCommandCenter
 
                     Case 110
                 End Select
+                If SetAsSupportGen Is Nothing Then Exit Sub
 
                 '-------------------------------------------------------------------------------
                 ConnectStartObjType = DesignSectionTagManager.ItemTypeFromTag(ItemTagConnectList(1))
@@ -408,13 +409,13 @@ Partial Module MOD_DeepCommandCenter
                             If Math.Abs(Math.Sin(RAD(SetAsSupportGen.Angle))) < 0.3 Then
                                 Dim msg As String = "Would you like to make the slab element horizontal?"
                                 If MsgBox(msg, vbYesNo, MyProgName & ":  Option") = vbYes Then
-                                    SetAsSupportGen.EndNode.Z = y(0)
+                                    SetAsSupportGen.EndNode.Z = SetAsSupportGen.StartNode.Z
                                 End If
                             End If
                             If Math.Abs(Math.Sin(RAD(SetAsSupportGen.Angle))) > 0.7 Then
                                 Dim msg As String = "Would you like to make the slab element vertical?"
                                 If MsgBox(msg, vbYesNo, MyProgName & ":  Option") = vbYes Then
-                                    SetAsSupportGen.EndNode.X = x(0)
+                                    SetAsSupportGen.EndNode.X = SetAsSupportGen.StartNode.X
                                 End If
                             End If
                         End If
