@@ -35,8 +35,11 @@ Partial Module MOD_DeepCommandCenter
                         Dim s As String = "Would you like to make the pile element vertical?"
                         If (MsgBox(s, MsgBoxStyle.YesNo, MyProgName & ":  Option") = MsgBoxResult.Yes) Then
                             SE.EndNode.X = x(0)
+                            SE.Angle = 90.0
+                        Else
+                            SE.EndNode.X = x(1)
+                            SE.Angle = Mod_Math.FindAnglefromX(SE.x2, SE.z2, SE.x1, SE.z1) * 180 / PI - 180
                         End If
-                        SE.Angle = 90.0
                     Else
                         SE.EndNode.X = x(1)
                         ' This converts the radian result to degrees and shifts it by 180.
@@ -115,8 +118,11 @@ Partial Module MOD_DeepCommandCenter
                                 Dim s As String = "Would you like to make the pile element vertical?"
                                 If (MsgBox(s, MsgBoxStyle.YesNo, MyProgName & ":  Option") = MsgBoxResult.Yes) Then
                                     SE.EndNode.X = x(0)
+                                    SE.Angle = 90.0
+                                Else
+                                    SE.EndNode.X = x(1)
+                                    SE.Angle = Mod_Math.FindAnglefromX(SE.x2, SE.z2, SE.x1, SE.z1) * 180 / PI - 180
                                 End If
-                                SE.Angle = 90.0
                             Else
                                 SE.EndNode.X = x(1)
                                 SE.Angle = Mod_Math.FindAnglefromX(SE.x2, SE.z2, SE.x1, SE.z1) * 180 / PI - 180
@@ -185,8 +191,11 @@ Partial Module MOD_DeepCommandCenter
                         Dim s As String = "Would you like to make the pile element vertical?"
                         If (MsgBox(s, MsgBoxStyle.YesNo, MyProgName & ":  Option") = MsgBoxResult.Yes) Then
                             SE.EndNode.X = x(0)
+                            SE.Angle = 90.0
+                        Else
+                            SE.EndNode.X = x(1)
+                            SE.Angle = Mod_Math.FindAnglefromX(SE.x2, SE.z2, SE.x1, SE.z1) * 180 / PI - 180
                         End If
-                        SE.Angle = 90.0
                     Else
                         SE.EndNode.X = x(1)
                         SE.Angle = Mod_Math.FindAnglefromX(SE.x2, SE.z2, SE.x1, SE.z1) * 180 / PI - 180
@@ -254,8 +263,11 @@ Partial Module MOD_DeepCommandCenter
                             Dim s As String = "Would you like to make the pile element vertical?"
                             If (MsgBox(s, MsgBoxStyle.YesNo, MyProgName & ":  Option") = MsgBoxResult.Yes) Then
                                 SE.EndNode.X = x(0)
+                                SE.Angle = 90.0
+                            Else
+                                SE.EndNode.X = x(1)
+                                SE.Angle = Mod_Math.FindAnglefromX(SE.x2, SE.z2, SE.x1, SE.z1) * 180 / PI - 180
                             End If
-                            SE.Angle = 90.0
                         Else
                             SE.EndNode.X = x(1)
                             SE.Angle = Mod_Math.FindAnglefromX(SE.x2, SE.z2, SE.x1, SE.z1) * 180 / PI - 180
@@ -349,9 +361,10 @@ Partial Module MOD_DeepCommandCenter
             If OptAskMakeHorizontal Then
                 Dim s As String = "Would you like to make the slab element horizontal?"
                 If (MsgBox(s, MsgBoxStyle.YesNo, MyProgName & ":  Option") = MsgBoxResult.Yes) Then
-                    SE.EndNode.X = x(0)
+                    SE.EndNode.Z = y(0)
                 End If
-                SE.Angle = 90.0
+                SE.EndNode.X = x(1)
+                SE.Angle = Mod_Math.FindAnglefromX(SE.x2, SE.z2, SE.x1, SE.z1) * 180 / PI - 180
             Else
                 SE.EndNode.X = x(1)
                 SE.Angle = Mod_Math.FindAnglefromX(SE.x2, SE.z2, SE.x1, SE.z1) * 180 / PI - 180
@@ -528,11 +541,7 @@ Partial Module MOD_DeepCommandCenter
             ST.SurfaceR(0).Y = EL1
             ST.SurfaceR(0).X = x0
 
-            Dim L As Double = Abs((x2 - ST.SurfaceR(0).X))
-            ' The far point follows the same rule, measured over the run to the old last point.
-            ' EL1 0, a run of 15 and 5 degrees give about 1.31.
-            ST.SurfaceR(1).Y = EL1 + Tan(ang) * L
-            ' Without a right wall, point 1 keeps the X it had before the resize. With one, Windx
+            ' Without a right wall, point 1 takes the old outer X, x2. With one, Windx
             ' 1 runs to the model's right edge and Windx 0 stops at the right wall.
             If DS.UseRightWall Then
                 If Windx = 1 Then
@@ -540,7 +549,13 @@ Partial Module MOD_DeepCommandCenter
                 Else
                     ST.SurfaceR(1).X = DS.Staging(1).MyWall.X
                 End If
+            Else
+                ST.SurfaceR(1).X = x2
             End If
+            Dim L As Double = Abs((ST.SurfaceR(1).X - ST.SurfaceR(0).X))
+            ' The far point follows the same rule, measured over the run to its final X.
+            ' EL1 0, a run of 15 and 5 degrees give about 1.31.
+            ST.SurfaceR(1).Y = EL1 + Tan(ang) * L
         End Sub
 
         ''' <summary>
