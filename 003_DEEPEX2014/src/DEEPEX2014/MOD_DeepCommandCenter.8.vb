@@ -141,7 +141,7 @@ Partial Module MOD_DeepCommandCenter
                     DS.UseFE = False
                 Case 902
                     DS.UseConventional = True
-                    DS.UseSprings = False
+                    DS.UseSprings = True
                     DS.UseFE = False
             End Select
         End Sub
