@@ -194,11 +194,11 @@ Partial Module MOD_DeepCommandCenter
                     DS.SetLevelSurface(VAL, -1, DesignReferencePoint.DRP_Right, MyN, MyN, P3)
                 End If
             Else
-                ' The old first-point level is read before it is overwritten, because the whole
-                ' surface is then moved by the difference.
+                ' The old first-point level is read first, because the whole surface is moved by
+                ' the difference.
                 Dim OffsetY As Double = DS.Staging(0).S(MyN).SurfaceR(I).Y
-                DS.Staging(0).S(MyN).SurfaceR(I).Y = VAL
                 MoveSurfaceEL(DS.Staging(0).S(MyN).SurfaceR, VAL - OffsetY)
+                DS.Staging(0).S(MyN).SurfaceR(I).Y = VAL
                 If DS.UseRightWall Then
                     MatchCenterPointsForTwoWalls(DS.Staging(0).S(MyN), DS.Staging(1).S(MyN))
 
@@ -313,7 +313,6 @@ Partial Module MOD_DeepCommandCenter
                 DS.Staging(iW).S(MyN).SurfaceR(I).Y = VAL
 
                 If iW < nWalls Then
-                    I = DS.Staging(iW).S(MyN).SurfaceL.GetUpperBound(0)
                     DS.Staging(iW + 1).S(MyN).SurfaceL(I).Y = VAL
                 End If
             End If
