@@ -101,7 +101,7 @@ Partial Module MOD_DeepCommandCenter
                     If nB = 12 Then
                         DS.Staging(0).S(MyN).UseWallFRP = VALID
 
-                        If VALID = False Then DS.Staging(0).S(i_A1).RESIST_KP_EQUATION_DFR = 0 ' failure plane should revert to automatic if user is turning off wall friction on passive side.
+                        If VALID = False Then DS.Staging(0).S(MyN).RESIST_KP_EQUATION_DFR = 0 ' failure plane should revert to automatic if user is turning off wall friction on passive side.
                     End If
                     ' The water mode is always written to Water(0). When a right wall exists it is
                     ' copied to Water(1), so both sides end with the same mode. Example: code 15
@@ -168,16 +168,16 @@ Partial Module MOD_DeepCommandCenter
 
                     If nB = 29 Then
                         If VALID = True Then
-                            DS.Staging(0).S(i_A1).RESIST_KP_EQUATION_DFR = 1
+                            DS.Staging(0).S(MyN).RESIST_KP_EQUATION_DFR = 1
                         Else
-                            DS.Staging(0).S(i_A1).RESIST_KP_EQUATION_DFR = 0
+                            DS.Staging(0).S(MyN).RESIST_KP_EQUATION_DFR = 0
                         End If
                     End If
                     If nB = 30 Then
                         If VALID = True Then
-                            DS.Staging(0).S(i_A1).RESIST_KP_EQUATION_DFR = 3
+                            DS.Staging(0).S(MyN).RESIST_KP_EQUATION_DFR = 3
                         Else
-                            DS.Staging(0).S(i_A1).RESIST_KP_EQUATION_DFR = 0
+                            DS.Staging(0).S(MyN).RESIST_KP_EQUATION_DFR = 0
                         End If
                     End If
 
@@ -335,7 +335,7 @@ Partial Module MOD_DeepCommandCenter
                         If nB = 12 Then
                             DS.Staging(1).S(MyN).UseWallFRP = VALID
 
-                            If VALID = False Then DS.Staging(1).S(i_A1).RESIST_KP_EQUATION_DFR = 0 ' failure plane should revert to automatic if user is turning off wall friction on passive side.
+                            If VALID = False Then DS.Staging(1).S(MyN).RESIST_KP_EQUATION_DFR = 0 ' failure plane should revert to automatic if user is turning off wall friction on passive side.
                         End If
 
                         If (nB >= 13 And nB <= 16) Or nB = 72 Or nB = 76 Then
@@ -398,16 +398,16 @@ Partial Module MOD_DeepCommandCenter
 
                         If nB = 29 Then
                             If VALID = True Then
-                                DS.Staging(1).S(i_A1).RESIST_KP_EQUATION_DFR = 1
+                                DS.Staging(1).S(MyN).RESIST_KP_EQUATION_DFR = 1
                             Else
-                                DS.Staging(1).S(i_A1).RESIST_KP_EQUATION_DFR = 0
+                                DS.Staging(1).S(MyN).RESIST_KP_EQUATION_DFR = 0
                             End If
                         End If
                         If nB = 30 Then
                             If VALID = True Then
-                                DS.Staging(1).S(i_A1).RESIST_KP_EQUATION_DFR = 3
+                                DS.Staging(1).S(MyN).RESIST_KP_EQUATION_DFR = 3
                             Else
-                                DS.Staging(1).S(i_A1).RESIST_KP_EQUATION_DFR = 0
+                                DS.Staging(1).S(MyN).RESIST_KP_EQUATION_DFR = 0
                             End If
                         End If
 
@@ -524,7 +524,7 @@ Partial Module MOD_DeepCommandCenter
             If OptCheckIfApplicable = True Then
                 If DS.UseConventional = True Then
                     For iw As Integer = 0 To DS.GetNumberOfWalls
-                        Dim gwapplicable As Boolean
+                        Dim gwapplicable As Boolean = False
                         For iST As Integer = 0 To DS.GetNumberOfStages
                             If DS.Staging(iw).S(iST).Drive_PressureMethod = 14 Then
                                 gwapplicable = True
