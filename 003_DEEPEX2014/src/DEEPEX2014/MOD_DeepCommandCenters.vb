@@ -40,9 +40,8 @@ Partial Module MOD_DeepCommandCenter
                 ' P3.WallSections.
                 [iS] = P3.DesignSections(DSindex).Staging(Math.Max(iW, 0)).MyWall.MyWallIndex
                 myWT = MOD_WallTypeClass.WallTypeClasses(P3.WallSections([iS]).WallTypeClassIndex)
-                ' This leaves the whole procedure. With Windex = -1, every wall after the first
-                ' one without a rebar mat is skipped as well.
-                If Not myWT.UsesRebarMAT Then Exit Sub
+                ' A wall without a rebar mat is skipped, and the loop goes on to the next wall.
+                If Not myWT.UsesRebarMAT Then Continue For
                 Dim tmpWall As MOD_Walls.Wall = P3.WallSections([iS])
                 Dim CMPRSS As Boolean = True
                 Dim TNSN As Boolean
