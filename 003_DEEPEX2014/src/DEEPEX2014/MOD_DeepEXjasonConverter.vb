@@ -1,3 +1,4 @@
+Imports System.Globalization
 Imports System.IO
 Imports System.Text.RegularExpressions
 Imports Newtonsoft.Json
@@ -54,7 +55,7 @@ Module MOD_DeepEXjasonConverter
                 ElseIf line.StartsWith("Recommended wall data:") Then
                     wallExample.RecommendedWall = ParseRecommendedWall(line)
                 ElseIf line.StartsWith("Bracing method:") Then
-                    wallExample.BracingMethod = line.Split(":"c)(1).Trim()
+                    wallExample.BracingMethod = line.Split(New Char() {":"c}, 2)(1).Trim()
                 ElseIf line.StartsWith("Support ") AndAlso line.Contains("installed on stage") Then
                     wallExample.Supports.Add(ParseSupport(line))
                 End If
@@ -87,7 +88,7 @@ Module MOD_DeepEXjasonConverter
         Dim match As Match = Regex.Match(line, pattern)
         If match.Success Then
             Return New Dictionary(Of String, Object) From {
-            {"value", Double.Parse(match.Groups(1).Value)},
+            {"value", Double.Parse(match.Groups(1).Value, CultureInfo.InvariantCulture)},
             {"unit", match.Groups(2).Value}
         }
         End If
@@ -106,7 +107,7 @@ Module MOD_DeepEXjasonConverter
         If match.Success Then
             Return New Dictionary(Of String, Object) From {
                 {"elevation", New Dictionary(Of String, Object) From {
-                    {"value", Double.Parse(match.Groups(1).Value)},
+                    {"value", Double.Parse(match.Groups(1).Value, CultureInfo.InvariantCulture)},
                     {"unit", If(match.Groups(2).Success AndAlso Not String.IsNullOrWhiteSpace(match.Groups(2).Value), match.Groups(2).Value, "m")}
                 }},
                 {"description", match.Groups(3).Value.Trim()}
