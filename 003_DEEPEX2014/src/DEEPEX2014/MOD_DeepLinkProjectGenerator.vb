@@ -720,8 +720,9 @@ Module MOD_DeepLinkProjectGenerator
             prj.GlobalProjectDB.ResetSurfaces()
             prj.CurrentModel().ClearAllSurfaces()
 
-            ' At least one 3D surface must exist. The first one supplies the outer boundary and is
-            ' never used as a stage perimeter.
+            ' Without any 3D surface nothing is rebuilt. The first one supplies the outer boundary
+            ' and is never used as a stage perimeter.
+            If P3.Surfaces3D.Count = 0 Then Return
             Dim initialPerimeter3d As SimpleSurfacePerimeter = Extract3dSurfaceOuterPerimeter(P3.Surfaces3D(0), P3.Perimeters3D)
             Dim stagePerimeters3d As New List(Of SimpleSurfacePerimeter)
 
@@ -1483,9 +1484,10 @@ Module MOD_DeepLinkProjectGenerator
                 Dim WL As MOD_Wales3D.WaleSegment.WalerBeamResults = WaleSegment.MyWaler
                 ' A wale without results ends the whole results export: later wales get no graphs.
                 If WL.RES Is Nothing Then Return
-                ' The model wale must exist under the same tag; its transform is copied without a
-                ' check.
+                ' The model wale is looked up under the same tag; a wale missing from the model
+                ' gets no graphs.
                 Dim waleDx As DeepExLink.WaleSegmentDx = currentProject.CurrentModel.GetWaleSegmentByTag(WaleSegment.Tag)
+                If waleDx Is Nothing Then Continue For
                 For i As Integer = 0 To WL.RES.Length - 1
                     Dim WLR As MOD_Wales3D.WaleSegment.WalerBeamStageResults = WL.RES(i)
                     ' One graph per wale and stage, tagged GRAPH_{wale tag}_STAGE_{stage index}.
