@@ -83,6 +83,7 @@ Partial Module MOD_DesignSectionClass
             ReDim S(N1, n4)
             S(0, 0) = "Wall#"
             S(0, 1) = "Left wall"
+            If UseRightWall Then S(0, 2) = "Right wall"
             If FSb >= 0.0 Or FSb_NonConceLeft >= 0.0 Then
                 N2 += 1
                 S(N2, 0) = "FS basal general"
@@ -378,6 +379,10 @@ Partial Module MOD_DesignSectionClass
             End If
             ' Titles the table and passes the stored table position for placement.
             MODgraphs.DrawTableGR(g, True, 0, 0, 1, MyXo, MyZo, MySR, False, "Soil properties", 6, 300, MyFont, MyFont7R, True, MyBrush, MyFcolor, Me.CustomSoilLineTablePosition)
+            MyFont7R.Dispose()
+            For Each b As Brush In MyBrush
+                If b IsNot Nothing Then b.Dispose()
+            Next
         End Sub
         Public Sub SetTableOfCoordinates(ByRef S As String(,), ByRef ST As Stage, ByRef SIDE As Integer)
             ' SIDE of zero or below takes the left surface, any other value the right.
@@ -442,6 +447,7 @@ Partial Module MOD_DesignSectionClass
             ' The arrow starts 7 px below the toe so it does not overlap the wall bottom.
             AY1 += 7
             MODgraphs.DrawLeader(g, AX1, AY1, ForceScale, thx, 10, 0, CStr(Math.Round(N, 2)) + " " + ProjectInfo.UnitWL, Fbrush, MyFont)
+            Fbrush.Dispose()
         End Sub
         Sub PerformFEM(ByRef NDES As Integer, ByRef DS As DesignSection, ByRef MySL As List(Of MODsoils.Soil), ByRef MyScratch As MOD_ScratchWriter.ScratchWriter)
             Dim femFolder As String
