@@ -44,11 +44,11 @@ Partial Module MOD_DesignSectionClass
             Dim iW_L As Integer = 0
             Dim iW_R As Integer = 1
             ' This calls the single-Stage overload, where -1 means no tip-wedge result. The left
-            ' value counts only above zero and the right value at zero or above; when both count
+            ' and right values each count at zero or above; when both count
             ' the smaller wins, so 1.3 and 1.1 give 1.1.
             Dim FSminL As Double = ReturnCriticalDS_FStipWedge(Staging(iW_L).S(MyN))
 
-            If FSminL > 0 Then Result = FSminL
+            If FSminL >= 0 Then Result = FSminL
 
             If UseRightWall Then
                 Dim FSminR As Double = ReturnCriticalDS_FStipWedge(Staging(iW_R).S(MyN))
