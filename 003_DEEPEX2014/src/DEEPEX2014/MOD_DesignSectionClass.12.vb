@@ -169,8 +169,12 @@ Partial Module MOD_DesignSectionClass
 			End If
 
 			If FindProjectionPointToLine(Me.Staging(0).MyWall.Y, Me.Staging(0).MyWall.X, Phi, x1, y1, XPROJ, YPROJ) Then
-				' The local x is the first wall's X plus the distance to the projected point. For
-				' example, wall X = 10 and a projection 3 units away give 13.
+				' The local x is the first wall's X plus or minus the distance to the projected point,
+				' depending on the side. For example, wall X = 10 and a projection 3 units away on
+				' the larger-x side give 13.
+				If (XPROJ - Me.Staging(0).MyWall.X) * Math.Cos(Phi) < 0 Then
+					Return Me.Staging(0).MyWall.X - Math.Sqrt((XPROJ - Me.Staging(0).MyWall.X) ^ 2 + (YPROJ - Me.Staging(0).MyWall.Y) ^ 2)
+				End If
 				Return Me.Staging(0).MyWall.X + Math.Sqrt((XPROJ - Me.Staging(0).MyWall.X) ^ 2 + (YPROJ - Me.Staging(0).MyWall.Y) ^ 2)
 			Else
 				Return x1
