@@ -114,7 +114,7 @@ Partial Module MOD_DesignSectionClass
             End If
 
             ' Per wall, an RT wall adds a bearing capacity row and a cantilever shear limit adds
-            ' one. Under MSE drive (method 17), only reinforcement methods 0 and 1 add a row here.
+            ' one. Under MSE drive (method 17), every reinforcement method adds the coherent row.
             If UseConventional And DontUseWalls = False Then
                 Dim nextWall As Integer = GetNumberOfWalls()
                 For n As Integer = 0 To nextWall
@@ -126,7 +126,9 @@ Partial Module MOD_DesignSectionClass
                             Case 1
                                 IMAXc += 1
                             Case 2
+                                IMAXc += 1
                             Case 3
+                                IMAXc += 1
                         End Select
                     End If
                     If Staging(n).S(MyN).LimitCantileverShear Then IMAXc += 1
@@ -237,7 +239,6 @@ Partial Module MOD_DesignSectionClass
                     IMAXc += 5
                 Else
                     IMAXc += 2
-                    If myStage.PerformStrengthReductionAnalysis Then IMAXc += 1
                 End If
                 ' Accelerations are rounded to three decimals and turned into text here, so
                 ' 0.12345 becomes "0.123", formatted by the current culture. When EQ is off these
@@ -336,10 +337,12 @@ Partial Module MOD_DesignSectionClass
                             If Staging(n).MyWall.adhesionPerSu > 0 Then
                                 If Staging(n).S(MyN).UseWallKaC = True Or Staging(n).S(MyN).UseWallKpC = True Then IMAXc += 1
                             End If
-                            If Staging(n).S(MyN).UseBaseResistanceInToeFS Then IMAXc += 1
                         Next
                     End If
                 End If
+                For n As Integer = 1 To nWalls
+                    If Staging(n).S(MyN).UseBaseResistanceInToeFS Then IMAXc += 1
+                Next
 
                 'CALTRANS'
                 If MyStage.WallBeamAnalysisType = 3 Then
@@ -1121,6 +1124,7 @@ Partial Module MOD_DesignSectionClass
                         Case Else
                             tempString = GREEK_Sigma & ".h+u : m=" & Math.Round(MyStage.mDriveFluid_AboveGWT, info.RoundF + 2) & " m.GWT= " & Math.Round(MyStage.mDriveFluid_GWT, info.RoundF + 2) & info.UnitF & "/" & info.UnitL & "3"
                     End Select
+                    S(1, temp) = tempString
                 End If
 
                 If MyStage.DriveType_PressuresBelowGrade = 3 Then
@@ -1250,12 +1254,6 @@ Partial Module MOD_DesignSectionClass
                             S(1, temp) = "Assumptions"
                         End If
 
-                        If Staging(NW).MyWall.UseRT_Wall Then
-                            temp += 1
-                            S(0, temp) = "Bearing Capacity"
-                            S(1, temp) = LEMmethods.ReturnBCequation(Staging(NW).S(MyN).Bearing_Capacity_Equation)
-                        End If
-
                         Select Case Staging(NW).S(MyN).WallBeamAnalysisType
                             Case 0 : S(1, temp) = "Assume: Blum's method"
                             Case 1 : S(1, temp) = "Assume: FHWA simple span"
@@ -1263,6 +1261,12 @@ Partial Module MOD_DesignSectionClass
                             Case 3 : S(1, temp) = "California Shoring Manual-11"
                             Case 4 : S(1, temp) = "WMATA ACM 2015"
                         End Select
+
+                        If Staging(NW).MyWall.UseRT_Wall Then
+                            temp += 1
+                            S(0, temp) = "Bearing Capacity"
+                            S(1, temp) = LEMmethods.ReturnBCequation(Staging(NW).S(MyN).Bearing_Capacity_Equation)
+                        End If
 
                         'DRIVE'
                         temp2 = ""
@@ -1281,7 +1285,7 @@ Partial Module MOD_DesignSectionClass
                         If Staging(NW).S(MyN).Drive_PressureMethod = 15 Then temp2 = "CTA-17, 1.4 Fact"
                         If Staging(NW).S(MyN).Drive_PressureMethod = 6 Then
                             temp2 = "FHWA"
-                            Select Case MyStage.FHWA_PECK_SOFT_CLAY_METHOD
+                            Select Case Staging(NW).S(MyN).FHWA_PECK_SOFT_CLAY_METHOD
                                 Case 1
                                     temp2 = temp2 & " " & GREEK_GAMMA & ".t "
                                 Case 2
@@ -1298,7 +1302,7 @@ Partial Module MOD_DesignSectionClass
 
                         If Staging(NW).S(MyN).Drive_PressureMethod = SurchargeMethod_Wedge_SoilThrustFirst Then
                             temp2 = "German EAB"
-                            If MyStage.Drive_AdaptiveApparent_PressureMethod = 3 Then
+                            If Staging(NW).S(MyN).Drive_AdaptiveApparent_PressureMethod = 3 Then
                                 temp2 = "EAB: " & Math.Round(1 - Staging(NW).S(MyN).Drive_KaKoRat, 2) & GREEK_Sigma & ".Ka + " & Math.Round(Staging(NW).S(MyN).Drive_KaKoRat, 2) & GREEK_Sigma & ".Ko"
                             End If
                         End If
@@ -1320,7 +1324,7 @@ Partial Module MOD_DesignSectionClass
                         If Staging(NW).S(MyN).Drive_PressureMethod = 1 Then temp2 = "Ko"
                         If Staging(NW).S(MyN).Drive_PressureMethod = 2 Then
                             temp2 = "Peck 1969"
-                            Select Case MyStage.FHWA_PECK_SOFT_CLAY_METHOD
+                            Select Case Staging(NW).S(MyN).FHWA_PECK_SOFT_CLAY_METHOD
                                 Case 1
                                     temp2 = temp2 & " " & GREEK_GAMMA & ".t "
                                 Case 2
@@ -1561,6 +1565,7 @@ Partial Module MOD_DesignSectionClass
 
             StageWater = "EL_L= " & Math.Round(MyStage.Water.Z, 3) & " EL_R= " & Math.Round(MyStage.Water.Zexc, 3)
             tempString += StageWater
+            MyBrush.Dispose()
         End Sub
 
     End Class
