@@ -301,10 +301,10 @@ Partial Module MOD_DesignSectionClass
                 ' adhesion on for active pressures.
                 If ST.UseWallKaC = True Then
                     ItemList.Add("Vertical adhesion considered in active pressure calculations:")
-                    ItemList.Add("Vert. adhesion Su(%) = " & Math.Round(Staging(0).MyWall.adhesionPerSu, 3) & "%")
+                    ItemList.Add("Vert. adhesion Su(%) = " & Math.Round(Staging(iW).MyWall.adhesionPerSu, 3) & "%")
                     ' KaC = 2*sqrt(1 + adhesion/100). For example, 50% adhesion gives 2*sqrt(1.5)
                     ' = 2.449, and 0% gives 2.
-                    ItemList.Add("KaC= " & Math.Round(2 * Math.Sqrt(1 + Staging(0).MyWall.adhesionPerSu / 100), 3))
+                    ItemList.Add("KaC= " & Math.Round(2 * Math.Sqrt(1 + Staging(iW).MyWall.adhesionPerSu / 100), 3))
                 End If
             End If
 
@@ -397,7 +397,7 @@ Partial Module MOD_DesignSectionClass
             If ST.UseBaseResistanceInToeFS = True Then
                 ItemList.Add("Tip resistance from axial load considered in wall embedment safety factor:")
                 ItemList.Add("Tip resistance includes adhesion from " & Math.Round(Staging(iW).MyWall.adhesionPer, 2) & "% (c',Su), and ")
-                ItemList.Add("Interface friction angle percent " & GREEK_DELTA & ".i=" & Math.Round(Staging(0).MyWall.BaseDeltaPercent, 2) & "% " & GREEK_PHI)
+                ItemList.Add("Interface friction angle percent " & GREEK_DELTA & ".i=" & Math.Round(Staging(iW).MyWall.BaseDeltaPercent, 2) & "% " & GREEK_PHI)
             End If
 
             '*******************************************************************
