@@ -226,7 +226,7 @@ Partial Module MOD_DesignSectionClass
             For i = 0 To 1
                 PTX(i).X = Xo + (DX(i) - MyG.Xmin) * MyG.ScaleX
                 ' Screen Y grows downward, so plan Y is measured down from Ymax.
-                PTX(i).Y = Xo + (MyG.Ymax - DY(i)) * MyG.ScaleY
+                PTX(i).Y = Yo + (MyG.Ymax - DY(i)) * MyG.ScaleY
             Next i
             g.DrawLine(MyPen, PTX(0), PTX(1))
             ' L is 5 ft, or 1.5 m for any UnitSystem above 1. It is the arrow length and the
@@ -272,7 +272,7 @@ Partial Module MOD_DesignSectionClass
                 DY(0) = DY(0) - L * Math.Sin(_Angle + Math.PI / 2)
                 For j = 0 To 1
                     PTX(j).X = Xo + (DX(j) - MyG.Xmin) * MyG.ScaleX
-                    PTX(j).Y = Xo + (MyG.Ymax - DY(j)) * MyG.ScaleY
+                    PTX(j).Y = Yo + (MyG.Ymax - DY(j)) * MyG.ScaleY
                 Next j
                 g.DrawLine(MyPen, PTX(0), PTX(1))
             Next
@@ -329,9 +329,11 @@ Partial Module MOD_DesignSectionClass
                             Dim FRM As New FRM_GenericInput("Water elevation on left side", "Left water EL (" & MOD_3D_Project.Project3D.GeneralInfo.UnitL & ")", WaterElLeft)
                             FRM.ShowDialog()
                             WaterElLeft = FRM.getValue
+                            FRM.Dispose()
                             Dim frm2 As New FRM_GenericInput("Water elevation on right side", "Right water EL (" & MOD_3D_Project.Project3D.GeneralInfo.UnitL & ")", WaterElRight)
                             frm2.ShowDialog()
                             WaterElRight = frm2.getValue
+                            frm2.Dispose()
                         End If
                         ' The condense question is asked whether or not flood elevations were set.
                         MyMsg = "Would you like to create a condensed model (initial stage + stage with embankment)?"
