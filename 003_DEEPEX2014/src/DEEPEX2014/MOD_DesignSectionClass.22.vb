@@ -195,7 +195,7 @@ Partial Module MOD_DesignSectionClass
             ' Horizontal width of a band along the bottom; a thickness of 2 at 45 degrees gives 2.
             Dim ds1 As Double = thick / Math.Tan(TanAngle)
             ' Band starts are spaced so that the perpendicular spacing equals space1.
-            Dim spaceMinimumDistance As Double = space1 / Math.Cos(TanAngle)
+            Dim spaceMinimumDistance As Double = space1 / Math.Abs(Math.Sin(TanAngle))
             Dim YY(3) As Double
             Dim XX(3) As Double
             Dim SlopeTarget As Double = -Math.Tan(TanAngle)
