@@ -108,7 +108,7 @@ Public Module MOD_CrossSectionPlan
             C.ScalaXfactor = ScalaXfactor
 
             C.show_fencediagram = show_fencediagram
-            C.Tag = Tag
+            If CopyTag Then C.Tag = Tag
 
         End Sub
 
@@ -305,6 +305,9 @@ Public Module MOD_CrossSectionPlan
                 MODgraphs.DrawLeaderFrom_AddToPath(g, X, Y, mylength, myAngle1, 10, 0, Name, MyPen, MOD_DrawDeepEX2D.MyFontMedium, 0, GRP1)
                 GRP1.Widen(myPen1)
                 Path.DetectPath.GRP.AddPath(GRP1, False)
+                GRP.Dispose()
+                GRP1.Dispose()
+                myPen1.Dispose()
             End If
 
         End Sub
@@ -364,6 +367,7 @@ Public Module MOD_CrossSectionPlan
                 Dim xpoints As New List(Of Double)
                 Dim p As New List(Of ModMain.Dpoint)
                 Dim dist As New List(Of Double)
+                If DS(cntf).BoringIndex < 0 Then Continue For
                 Dim B As Boring = BL(DS(cntf).BoringIndex)
                 Dim mylength As Double = 0
                 ' Every segment is tested. On a hit, p1 holds the foot point on the segment and
@@ -372,11 +376,9 @@ Public Module MOD_CrossSectionPlan
                     If PointIsWithinLineSearchLimits(B.X, B.Y, Path.PT(i).x, Path.PT(i).y, Path.PT(i + 1).x, Path.PT(i + 1).y, p1.X, p1.Y, SearchWidth) Then
                         p.Add(p1)
                         dist.Add(Math.Sqrt((B.X - p1.X) ^ 2 + (B.Y - p1.Y) ^ 2))
-                        mylength += Math.Sqrt((p1.X - Path.PT(i).x) ^ 2 + (p1.Y - Path.PT(i).y) ^ 2)
-                        xpoints.Add(mylength)
-                    Else
-                        mylength += Math.Sqrt((Path.PT(i + 1).x - Path.PT(i).x) ^ 2 + (Path.PT(i + 1).y - Path.PT(i).y) ^ 2)
+                        xpoints.Add(mylength + Math.Sqrt((p1.X - Path.PT(i).x) ^ 2 + (p1.Y - Path.PT(i).y) ^ 2))
                     End If
+                    mylength += Math.Sqrt((Path.PT(i + 1).x - Path.PT(i).x) ^ 2 + (Path.PT(i + 1).y - Path.PT(i).y) ^ 2)
                 Next
                 Dim pc As Integer = 0
                 ' When several segments are in range, the one closest to the boring wins, and ties
@@ -459,11 +461,9 @@ Public Module MOD_CrossSectionPlan
                         If PointIsWithinLineSearchLimits(B.X, B.Y, Path.PT(j).x, Path.PT(j).y, Path.PT(j + 1).x, Path.PT(j + 1).y, p1.X, p1.Y, SearchWidth) Then
                             p.Add(p1)
                             dist.Add(Math.Sqrt((B.X - p1.X) ^ 2 + (B.Y - p1.Y) ^ 2))
-                            mylength += Math.Sqrt((p1.X - Path.PT(j).x) ^ 2 + (p1.Y - Path.PT(j).y) ^ 2)
-                            xpoints.Add(mylength)
-                        Else
-                            mylength += Math.Sqrt((Path.PT(j + 1).x - Path.PT(j).x) ^ 2 + (Path.PT(j + 1).y - Path.PT(j).y) ^ 2)
+                            xpoints.Add(mylength + Math.Sqrt((p1.X - Path.PT(j).x) ^ 2 + (p1.Y - Path.PT(j).y) ^ 2))
                         End If
+                        mylength += Math.Sqrt((Path.PT(j + 1).x - Path.PT(j).x) ^ 2 + (Path.PT(j + 1).y - Path.PT(j).y) ^ 2)
 
                     Next
                     Dim pc As Integer = 0
@@ -786,7 +786,7 @@ Public Module MOD_CrossSectionPlan
                 ' Xotable(j). Both are List references, so the caller's lists come back reordered.
                 For t As Integer = 1 To Xotable.Count - 1
                     If Xotable(i) > Xotable(t) And i < t Then
-                        Dim xtemp As Integer = Xotable(i)
+                        Dim xtemp As Double = Xotable(i)
                         Xotable(i) = Xotable(t)
                         Xotable(t) = xtemp
                         Dim itemp = inttable(i)
@@ -894,7 +894,7 @@ Public Module MOD_CrossSectionPlan
                             listoffencediagrams(ind).MyPen = mypen1
                             listoffencediagrams(ind).columnNumber = j
                             listoffencediagrams(ind).itemtag = myitemtag
-                            listoffencediagrams(ind).itemyposition = ytop + layerthickness
+                            listoffencediagrams(ind).itemyposition = listoffencediagrams(ind).PoinTopRight.Y - (listoffencediagrams(ind).PoinTopRight.Y - listoffencediagrams(ind).PoinBottomRight.Y) / 2
                             listoffencediagrams(ind).size = Math.Abs(listoffencediagrams(ind).PoinBottomRight.Y - listoffencediagrams(ind).PoinTopRight.Y)
                             ylevel -= layerthickness
                         End If
@@ -937,7 +937,7 @@ Public Module MOD_CrossSectionPlan
                         ' in elevation towards block thickness, and at R = 200 the offset no
                         ' longer counts. The r1 < r2 test keeps this an ascending exchange sort.
                         If (40 - 0.2 * FenceDiagramRatio) * connectionTable(col).Diferrence(r1) + (0.2 * FenceDiagramRatio + 60) * connectionTable(col).size(r1) > (40 - 0.2 * FenceDiagramRatio) * connectionTable(col).Diferrence(r2) + (0.2 * FenceDiagramRatio + 60) * connectionTable(col).size(r2) And r1 < r2 Then
-                            ' The tag, offset and index entries of r1 and r2 are exchanged as one
+                            ' The tag, offset, index and size entries of r1 and r2 are exchanged as one
                             ' record, so that position r still names a single link.
                             Dim tempdifference As Integer = connectionTable(col).Diferrence(r1)
                             Dim tempright As Integer = connectionTable(col).ListofRight(r1)
@@ -954,6 +954,9 @@ Public Module MOD_CrossSectionPlan
                             connectionTable(col).Diferrence(r2) = tempdifference
                             connectionTable(col).Leftitem(r2) = templeftitem
                             connectionTable(col).Rightitem(r2) = temprightitem
+                            Dim tempsize As Double = connectionTable(col).size(r1)
+                            connectionTable(col).size(r1) = connectionTable(col).size(r2)
+                            connectionTable(col).size(r2) = tempsize
                         End If
                     Next
                 Next
@@ -1018,8 +1021,8 @@ Public Module MOD_CrossSectionPlan
                                 joinpoints = FindConnectingRightPoint(listoffencediagrams(ColumnConnectionList(col).Leftitem(k1)), listoffencediagrams(ColumnConnectionList(col).Leftitem(k2)), listoffencediagrams(ColumnConnectionList(col).Rightitem(k1)))
                                 listOfdrawfenceobject.Add(New DrawFenceObject(joinpoints, listoffencediagrams(ColumnConnectionList(col).Leftitem(k1)).ItemName, listoffencediagrams(ColumnConnectionList(col).Leftitem(k1)).MyBrush, listoffencediagrams(ColumnConnectionList(col).Leftitem(k1)).MyPen, listoffencediagrams(ColumnConnectionList(col).Leftitem(k1)).SoilDBId, listoffencediagrams(ColumnConnectionList(col).Leftitem(k1))))
                                 listoffencediagrams(ColumnConnectionList(col).Leftitem(k1)).isconectedtotheright = True
-                                listoffencediagrams(ColumnConnectionList(col).Leftitem(k2)).isconectedtotheleft = True
-                                listoffencediagrams(ColumnConnectionList(col).Rightitem(k1)).isconectedtotheright = True
+                                listoffencediagrams(ColumnConnectionList(col).Leftitem(k2)).isconectedtotheright = True
+                                listoffencediagrams(ColumnConnectionList(col).Rightitem(k1)).isconectedtotheleft = True
                                 ' Blocks lying in the same column between the two joined left
                                 ' blocks pinch out at joinpoints(2). Each gets a triangle from
                                 ' that point to its right edge.
@@ -1668,8 +1671,8 @@ Public Module MOD_CrossSectionPlan
                                             End If
                                         Next
                                     Next
-                                    Dim ytopcolumn As Double = listoffencediagrams(rightlist(leftlist.Count - 2)).PoinTopRight.Y
-                                    Dim ybottomcolumn As Double = listoffencediagrams(rightlist(leftlist.Count - 1) - 1).PoinBottomRight.Y
+                                    Dim ytopcolumn As Double = listoffencediagrams(rightlist(rightlist.Count - 2)).PoinTopRight.Y
+                                    Dim ybottomcolumn As Double = listoffencediagrams(rightlist(rightlist.Count - 1) - 1).PoinBottomRight.Y
                                     For g1 As Integer = 1 To edgepoints.Count - 1
                                         If edgepoints(g1).Y <> edgepoints(g1 - 1).Y Then
                                             Dim ycut1, ycut2, xcut1, xcut2 As Double
@@ -1710,11 +1713,11 @@ Public Module MOD_CrossSectionPlan
                                     ' Each later block starts at the cut where the previous one
                                     ' ended.
                                     If haslastpoint Then shape(3) = lastpoint
-                                    If k1 = rightlist(leftlist.Count - 2) + 1 Then
+                                    If k1 = rightlist(rightlist.Count - 2) + 1 Then
                                         shape(3).X = edgepoints(0).X
                                         shape(3).Y = edgepoints(0).Y
                                     End If
-                                    If k1 = rightlist(leftlist.Count - 1) - 1 Then
+                                    If k1 = rightlist(rightlist.Count - 1) - 1 Then
                                         shape(2).X = edgepoints(edgepoints.Count - 1).X
                                         shape(2).Y = edgepoints(edgepoints.Count - 1).Y
                                     End If
@@ -1816,13 +1819,15 @@ Public Module MOD_CrossSectionPlan
             mybo.MyLayers.Add(New SoilLayer)
             mybo.Name = "B@x.local" & Math.Round(myBoringx, 3)
             If matlist Is Nothing = False Then
+                matlist.Sort(Function(a, b) b.Top.CompareTo(a.Top))
                 For Each m As Materials In matlist
+                    If mybo.MyLayers.Count > 1 AndAlso mybo.MyLayers(mybo.MyLayers.Count - 1).LayerIndx = m.SoilIndex Then Continue For
 
                     Dim sl As New SoilLayer
 
                     ' Only the top is kept; each layer's bottom is implied by the next one. Layers
-                    ' follow the order of listOfdrawfenceobject, and nothing here sorts them by
-                    ' elevation.
+                    ' are taken from the highest top down, and a slice of the same soil as the
+                    ' layer above continues that layer.
                     sl.EL = m.Top
 
                     sl.Ko = m.Ko
@@ -2021,6 +2026,7 @@ Public Module MOD_CrossSectionPlan
 
                 For i As Integer = 1 To materiallist
                     If P3.Soils(MyBoring.MyLayers(i).LayerIndx).DatabaseID = Me.SoilDBId Then
+                        MyBrush.Dispose()
                         MyBrush = New SolidBrush(P3.Soils(MyBoring.MyLayers(i).LayerIndx).Color)
 
 
@@ -2030,10 +2036,10 @@ Public Module MOD_CrossSectionPlan
 
             Next
 
-            If Me.Points Is Nothing Then Exit Sub
+            If Me.Points Is Nothing Then MyBrush.Dispose() : MyPen.Dispose() : Exit Sub
             ' GetUpperBound returns −1 for an empty array.
             Dim np As Integer = Me.Points.GetUpperBound(0)
-            If np < 0 Then Exit Sub
+            If np < 0 Then MyBrush.Dispose() : MyPen.Dispose() : Exit Sub
             Dim p(np) As PointF
             For i As Integer = 0 To np
                 p(i).X = Xo + (Me.Points(i).X - MyG.Xmin) * MyG.ScaleX
@@ -2050,6 +2056,9 @@ Public Module MOD_CrossSectionPlan
             GRP.CloseFigure()
             g.FillPath(MyBrush, GRP)
             g.DrawPath(MyPen, GRP)
+            GRP.Dispose()
+            MyBrush.Dispose()
+            MyPen.Dispose()
 
         End Sub
         Public Shared Sub writeListToXml(ByRef w As XmlWriter, ByRef ID As String, ByRef L As List(Of DrawFenceObject))
