@@ -343,6 +343,9 @@ Public Module MOD_CrossSectionPlan
             MODgraphs.DrawLeaderFrom_AddToPath(g, X, Y, mylength, myAngle1, 10, 0, aname, MyPen, MOD_DrawDeepEX2D.MyFontMedium, 0, GRP1)
             GRP1.Widen(myPen1)
             Path.DetectPath.GRP.AddPath(GRP1, False)
+            GRP.Dispose()
+            GRP1.Dispose()
+            myPen1.Dispose()
 
         End Sub
         ''' <summary>
