@@ -810,7 +810,7 @@ Public Module MOD_CrossSectionPlan
                 connectionTable.Add(New columnsconnection())
                 ColumnConnectionList.Add(New columnsconnection())
                 ColumnConnectionList2.Add(New columnsconnection())
-                Dim x As Integer = Xotable(j)
+                Dim x As Double = Xotable(j)
                 MyBoring = MyBL(inttable(j))
                 Dim mypen1 As New Pen(Color.Black)
                 mypen1.Width = 1
@@ -1772,7 +1772,7 @@ Public Module MOD_CrossSectionPlan
             For i As Integer = 0 To xotable.Count - 1
                 For t As Integer = 1 To xotable.Count - 1
                     If xotable(i) > xotable(t) And i < t Then
-                        Dim xtemp As Integer = xotable(i)
+                        Dim xtemp As Double = xotable(i)
                         xotable(i) = xotable(t)
                         xotable(t) = xtemp
                         Dim itemp = inttable(i)
@@ -2013,7 +2013,7 @@ Public Module MOD_CrossSectionPlan
             For i As Integer = 0 To Xotable.Count - 1
                 For t As Integer = 1 To Xotable.Count - 1
                     If Xotable(i) > Xotable(t) And i < t Then
-                        Dim xtemp As Integer = Xotable(i)
+                        Dim xtemp As Double = Xotable(i)
                         Xotable(i) = Xotable(t)
                         Xotable(t) = xtemp
                         Dim itemp = inttable(i)
