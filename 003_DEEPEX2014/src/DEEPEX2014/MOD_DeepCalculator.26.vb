@@ -960,7 +960,7 @@ L7:
                         ASt = vbNewLine & TabL &
                             "Base actions for soil are now multiplied by appropriate factors (in this case Code uses ACTIVE factor"
                         ASt &= TabL & vbTab & "m drive.earth.Active = " & AW & vbNewLine
-                        ASt &= TabL & vbTab & "m_Resisting earth= 1/Design approach F_RES = 1/" & tempUserCode.S(0).F_RES & " = " & Math.Round(SoilDivider) & vbNewLine
+                        ASt &= TabL & vbTab & "m_Resisting earth= 1/Design approach F_RES = 1/" & tempUserCode.S(0).F_RES & " = " & Math.Round(SoilDivider, 3) & vbNewLine
                         ASt &= TabL & vbTab & "Note: water pressures are multiplied on the net water load within the beam analysis"
                         If AW <> 1 Then
                             MyXML.Add_SimpleEqual("m", "drive.Earth", Math.Round(AW, 3), " (load factor on active driving earth pressures from design approach)")
@@ -976,7 +976,7 @@ L7:
                         ASt = vbNewLine & TabL &
                             "Base actions for soil are now multiplied by appropriate factors (in this case Code uses At-rest factor"
                         ASt &= TabL & vbTab & "m drive.earth.Atrest = " & AW & vbNewLine
-                        ASt &= TabL & vbTab & "m_Resisting earth= 1/Design approach F_RES = 1/" & tempUserCode.S(0).F_RES & " = " & Math.Round(SoilDivider) & vbNewLine
+                        ASt &= TabL & vbTab & "m_Resisting earth= 1/Design approach F_RES = 1/" & tempUserCode.S(0).F_RES & " = " & Math.Round(SoilDivider, 3) & vbNewLine
                         ASt &= TabL & vbTab & "Note: water pressures are multiplied on the net water load within the beam analysis"
                         If AW <> 1 Then
                             MyXML.Add_SimpleEqual("m", "drive.Earth", Math.Round(AW, 3), " (load factor on at-rest driving earth pressures from design approach)")
