@@ -453,7 +453,7 @@ Partial Module MOD_DeepCalculator
                                     End If
                                     If MyW.SpRJ(i).SoilIndex(MyN) <> EsoilI And MyW.SvR(i, MyN) > 0 Then
                                         MyXML.Add_TwoParameterMultiply(GREEK_Sigma, "h.eff.R@EL(" & Math.Round(MyW.RES.EL(i), 3) & ")", GREEK_Sigma, "h.eff.unfactored", Math.Round(MyFs_DriveRight, 3), "", Math.Round(MyW.SpRJ(i).R(MyN), 3), MyI.UnitS & " (on left wall side)")
-                                        EsoilI = MyW.SpRI(i).SoilIndex(MyN)
+                                        EsoilI = MyW.SpRJ(i).SoilIndex(MyN)
                                     End If
 
                                 End If
