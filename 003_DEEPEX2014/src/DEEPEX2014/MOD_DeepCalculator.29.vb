@@ -294,7 +294,7 @@ Partial Module MOD_DeepCalculator
                                         If Left > 0 Or Right < 0 Then
                                             DrivingSide = -1
                                             Exit Function
-                                        ElseIf Left < 0 Or Right > 1 Then
+                                        ElseIf Left < 0 Or Right > 0 Then
                                             DrivingSide = 1
                                             Exit Function
                                         End If
@@ -327,7 +327,7 @@ Partial Module MOD_DeepCalculator
                                     If Left > 0 Or Right < 0 Then
                                         DrivingSide = -1
                                         Exit Function
-                                    ElseIf Left < 0 Or Right > 1 Then
+                                    ElseIf Left < 0 Or Right > 0 Then
                                         DrivingSide = 1
                                         Exit Function
                                     End If
