@@ -368,6 +368,7 @@ Partial Module MOD_DeepCalculator
                             lk = 0
                         End If
 
+                        If i = j And i = MyW.RES.EL.GetUpperBound(0) Then Continue For
                         'Adjust if the surcharge/effect is applied to one single element
                         If i = j Then
                             ' When both elevations fall in one element, the range is widened to
