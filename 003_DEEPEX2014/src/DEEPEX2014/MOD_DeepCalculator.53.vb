@@ -489,10 +489,12 @@ Partial Module MOD_DeepCalculator
         ' becomes ReqToe when only the passive check is used.
         T = MFemb(iToeBase_c(0))
 
-        Place_MomentFromNodeToNode(MyN, MyW, MFemb, Vtemp, Dxtemp, Wy, P, VIVB, iToeBase_c(0), iToeBase_c(1), MyWinst)
-        ' Each span's lower support is reset to 0 before the next span is placed from it.
-        MFemb(iToeBase_c(1)) = 0
-        MFemb(iToeBase_c(0)) = T
+        If iToeBase_c.GetUpperBound(0) > 0 Then
+            Place_MomentFromNodeToNode(MyN, MyW, MFemb, Vtemp, Dxtemp, Wy, P, VIVB, iToeBase_c(0), iToeBase_c(1), MyWinst)
+            ' Each span's lower support is reset to 0 before the next span is placed from it.
+            MFemb(iToeBase_c(1)) = 0
+            MFemb(iToeBase_c(0)) = T
+        End If
 
         If iToeBase_c.GetUpperBound(0) > 1 Then
 
@@ -583,7 +585,7 @@ Partial Module MOD_DeepCalculator
 
             Place_CantSlope(MyN, MyW, SCant, MFemb, Vtemp, Dxtemp, Wy, P, VIVB, DS.ProjectInfo, MyWinst)
             Place_CantDeflections(MyN, MyW, DXCant, Ecantslopedeflectend, SCant, MFemb, Vtemp, Dxtemp, Wy, P, VIVB, DS.ProjectInfo, MyWinst)
-            Reallign_DX(MyN, MyW, iToeBase_c(B0), iToeBase_c(MyAdd - 1), DXCant, 0, 0, False, True, True)
+            If MyAdd > 0 Then Reallign_DX(MyN, MyW, iToeBase_c(B0), iToeBase_c(MyAdd - 1), DXCant, 0, 0, False, True, True)
 
             If MyAdd - 1 >= 1 Then
                 For i1 = MyAdd - 1 To 1 Step -1
