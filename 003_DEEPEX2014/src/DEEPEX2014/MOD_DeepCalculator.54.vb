@@ -452,7 +452,6 @@ Startover:
                         For f = NEC_I(EmbedCount) To MyW.Nd - 1
                             Ld_star(EmbedCount) += ((VJ(f) + VI(f + 1)) * powi * (MyW.RES.EL(f) - MyW.RES.EL(f + 1))) / 2 + QL(f) 'this is the ld hold
                         Next f
-                        Ld_star(0) += QL(NEC_I(EmbedCount))
                     Catch ex As Exception
                     End Try
                 End If
