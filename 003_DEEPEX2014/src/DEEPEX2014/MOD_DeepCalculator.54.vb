@@ -553,12 +553,14 @@ Startover:
                 Next i
                 Place_MomentFromNodeToNode(MyN, MyW, M1, VI_FULL, VJ_FULL, VI, VJ, QL, 0, NEC_I(0), MyWinst)
                 ToeReq = M1(NEC_I(0))
-                Place_MomentFromNodeToNode(MyN, MyW, M1, VI_FULL, VJ_FULL, VI, VJ, QL, NEC_I(0), NEC_I(1), MyWinst)
-                ' Each lower support is reset to zero moment, so every span below the first
-                ' support acts as simply supported. Only the first support keeps the moment from
-                ' the wall top.
-                M1(NEC_I(1)) = 0
-                M1(NEC_I(0)) = ToeReq
+                If NEC_I.GetUpperBound(0) > 0 Then
+                    Place_MomentFromNodeToNode(MyN, MyW, M1, VI_FULL, VJ_FULL, VI, VJ, QL, NEC_I(0), NEC_I(1), MyWinst)
+                    ' Each lower support is reset to zero moment, so every span below the first
+                    ' support acts as simply supported. Only the first support keeps the moment from
+                    ' the wall top.
+                    M1(NEC_I(1)) = 0
+                    M1(NEC_I(0)) = ToeReq
+                End If
                 If NEC_I.GetUpperBound(0) > 1 Then
                     For f = 1 To NEC_I.GetUpperBound(0) - 1
                         Place_MomentFromNodeToNode(MyN, MyW, M1, VI_FULL, VJ_FULL, VI, VJ, QL, NEC_I(f), NEC_I(f + 1), MyWinst)
@@ -680,7 +682,7 @@ Startover:
                     Place_CantSlope(MyN, MyW, Ax, M1, VI_FULL, VJ_FULL, VI, VJ, QL, DS.ProjectInfo, MyWinst)
                     Place_CantDeflections(MyN, MyW, dx, sdx, Ax, M1, VI_FULL, VJ_FULL, VI, VJ, QL, DS.ProjectInfo, MyWinst)
                     'For/j the shoring condition dx should be 0 at bottom and max at top of sheet pile
-                    Reallign_DX(MyN, MyW, NEC_I(j), NEC_I(EmbedCount - 1), dx, 0, 0, False, True, True)
+                    If EmbedCount > 0 Then Reallign_DX(MyN, MyW, NEC_I(j), NEC_I(EmbedCount - 1), dx, 0, 0, False, True, True)
                     'Full System
                     If EmbedCount - 1 >= 1 Then
                         For f = EmbedCount - 1 To 1 Step -1
