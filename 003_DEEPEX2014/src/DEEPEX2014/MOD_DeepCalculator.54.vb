@@ -769,6 +769,7 @@ Startover:
                 If M_i_extra > EmbedCount Then 'we have groups of supports
 
                     For i = 0 To EmbedCount
+                        If Array.IndexOf(NEC_I, PointsNearEL(i)) < 0 Then Continue For
                         ToeDist = MyW.RES.EL(NEC_I(i))
                         For l = 0 To TempEpass(i)
                             ' A grouped node's force is split equally. For example, 30 over two
