@@ -1,0 +1,75 @@
+Imports DEEPEX2014
+
+''' <summary>
+''' Mends of issue 106, group d: the wall beam solution of a stage (conventional analysis): the
+''' cantilever slope and deflection, the moment placed up from a lower node, the fixed-end moments
+''' of nodal point loads and the end-moment correction of a span, each run on plain input through
+''' the program's own routines.
+''' </summary>
+Public Class Mends106DTests
+
+    Private Shared Function Wall(ParamArray EL As Double()) As MOD_WallResults.WallResults
+        Dim W As New MOD_WallResults.WallResults
+        W.RES.EL = EL
+        Return W
+    End Function
+
+    <Fact>
+    Public Sub CantileverUnderATriangularLoadTurnsAndDeflectsAsTheBeamTables()
+        ' one element of 3 m fixed at the bottom, load 0 at the top to 6 at the bottom, EI 1000
+        ' (kN, m): shear 9 and moment 9 at the bottom; the top turns qL^3/24EI = 0.00675 (it was
+        ' -0.02025, the top load taken as base) and moves qL^4/30EI = 0.0162 (the load term was
+        ' never added, leaving 0)
+        Dim W = Wall(10.0, 7.0)
+        Dim EI(1, 0) As Double
+        EI(0, 0) = 1000.0 : EI(1, 0) = 1000.0
+        W.EI = EI
+        Dim MyI As New MODprojectInfo.ProjectInformation
+        MODprojectInfo.ResetProjectInfo(MyI, 6)
+        Dim Winst As New MOD_WallTemplate.WallInstance
+        Dim M1 As Double() = {0.0, 9.0}, Vi As Double() = {0.0, 9.0}, Vj(1) As Double
+        Dim wi As Double() = {0.0, 6.0}, wj(1) As Double, QL(1) As Double
+        Dim TH(1) As Double, DX(1) As Double, DX0(1) As Double
+        MOD_DeepCalculator.Place_CantSlope(0, W, TH, M1, Vi, Vj, wi, wj, QL, MyI, Winst)
+        Assert.Equal(0.00675, TH(0), 9)
+        MOD_DeepCalculator.Place_CantDeflections(0, W, DX, DX0, TH, M1, Vi, Vj, wi, wj, QL, MyI, Winst)
+        Assert.Equal(0.0162, DX(0), 9)
+    End Sub
+
+    <Fact>
+    Public Sub MomentPlacedUpFromTheLowestNodeMatchesTheOnePlacedDown()
+        ' nodes at 10, 8 and 5 under a shear of 4: down from the top -8 and -20; placed back up
+        ' from -20 it is -8 and 0 again (it took the element above each node, -28, and read the
+        ' elevation above node 0, an index error)
+        Dim W = Wall(10.0, 8.0, 5.0)
+        Dim Winst As New MOD_WallTemplate.WallInstance
+        Dim V As Double() = {4.0, 4.0, 4.0}, q(2) As Double, QL(2) As Double
+        Dim Down(2) As Double
+        MOD_DeepCalculator.Place_MomentFromNodeToNode(0, W, Down, V, V, q, q, QL, 0, 2, Winst)
+        Assert.Equal({0.0, -8.0, -20.0}, Down)
+        Dim Up As Double() = {0.0, 0.0, -20.0}
+        MOD_DeepCalculator.Place_MomentFromNodeToNode(0, W, Up, V, V, q, q, QL, 2, 0, Winst)
+        Assert.Equal(Down, Up)
+    End Sub
+
+    <Fact>
+    Public Sub PointLoadInASpanGivesTheFixedEndMomentsOfBothEnds()
+        ' span 10 to 4 (L = 6) with 9 at EL 8 (a = 2, b = 4): Pab^2/L^2 = 8 at the top, returned
+        ' as -8, and Pa^2b/L^2 = 4 at the bottom (they were -18 and 6, the lever arm taken as L)
+        Dim W = Wall(10.0, 8.0, 6.0, 4.0)
+        Dim q(3) As Double
+        Dim QL As Double() = {0.0, 9.0, 0.0, 0.0}
+        Assert.Equal(-8.0, MOD_DeepCalculator.FX_M1(0, q, q, QL, 0, 3, W, New MOD_WallTemplate.WallInstance), 9)
+        Assert.Equal(4.0, MOD_DeepCalculator.FX_M2(0, q, q, QL, 0, 3, W), 9)
+    End Sub
+
+    <Fact>
+    Public Sub EndMomentCorrectionOfASpanLeavesTheSpanAboveAlone()
+        ' span from node 1 (EL 8) to node 3 (EL 4), bottom end moment -6: the ramp gives -3 at
+        ' node 2 and -6 at node 3, and node 0 above the span keeps its 5 (it became 8)
+        Dim W = Wall(10.0, 8.0, 6.0, 4.0)
+        Dim M As Double() = {5.0, 0.0, 0.0, 0.0}
+        MOD_DeepCalculator.Recorrect_Fixed_FEM_M(M, W, 1, 3, 0.0, -6.0)
+        Assert.Equal({5.0, 0.0, -3.0, -6.0}, M)
+    End Sub
+End Class
