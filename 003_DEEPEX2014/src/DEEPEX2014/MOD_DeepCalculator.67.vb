@@ -190,9 +190,9 @@ Partial Module MOD_DeepCalculator
         For MyI = 0 To MyW.Nd
           'Establish new elevation
           If I + 1 <= MyNLayers Then
-            If MyW.RES.EL(MyI) <= MyB.MyLayers(I + 1).EL Then
+            Do While I + 1 <= MyNLayers AndAlso MyW.RES.EL(MyI) <= MyB.MyLayers(I + 1).EL
               I = I + 1
-            End If
+            Loop
           End If
 
           'check mylayer
@@ -290,9 +290,9 @@ Partial Module MOD_DeepCalculator
         For MyI = 0 To MyW.Nd
           'Establish new elevation
           If I + 1 <= MyNLayers Then
-            If MyW.RES.EL(MyI) < MyB.MyLayers(I + 1).EL Then
+            Do While I + 1 <= MyNLayers AndAlso MyW.RES.EL(MyI) < MyB.MyLayers(I + 1).EL
               I = I + 1
-            End If
+            Loop
           End If
 
           'check mylayer
