@@ -154,12 +154,12 @@ Namespace DEEPEX2014
                             If MyW.Res.EL(j) < MyB.MyLayers(CurN).EL And MyW.Res.EL(j) > MyB.MyLayers(CurN + 1).EL Then
                                 CurN = CurN
                             End If
-                            ' Layers are walked from the top down, one layer per node at most.
+                            ' Layers are walked from the top down, past every layer top a node passes.
                             ' This relies on MyW.Res.EL decreasing with j and on MyB.MyLayers
                             ' being 1-based with EL falling as the index rises.
-                            If MyW.Res.EL(j) <= MyB.MyLayers(CurN + 1).EL Then
+                            Do While CurN + 1 <= N AndAlso MyW.Res.EL(j) <= MyB.MyLayers(CurN + 1).EL
                                 CurN += 1
-                            End If
+                            Loop
                         End If
                         ' Keeps CurN within the boring once the last layer is reached.
                         CurN = Math.Min(CurN, N)
@@ -240,9 +240,9 @@ Namespace DEEPEX2014
                             If MyW.Res.EL(j) < MyB.MyLayers(CurN).EL And MyW.Res.EL(j) >= MyB.MyLayers(CurN + 1).EL Then
                                 CurN = CurN
                             End If
-                            If MyW.Res.EL(j) < MyB.MyLayers(CurN + 1).EL Then
+                            Do While CurN + 1 <= N AndAlso MyW.Res.EL(j) < MyB.MyLayers(CurN + 1).EL
                                 CurN += 1
-                            End If
+                            Loop
                         End If
                         CurN = Math.Min(CurN, N)
                         MyW.SpRI(j).SoilIndex(MyN) = MyB.MyLayers(CurN).LayerIndx
