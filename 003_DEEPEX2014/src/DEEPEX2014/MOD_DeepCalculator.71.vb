@@ -254,11 +254,11 @@ Partial Module MOD_DeepCalculator
                         n = n
                     End If
                     ' The J pass advances to the next layer when the node is at or below that
-                    ' layer's top. n moves down at most one layer per node. The march assumes
+                    ' layer's top. n moves down past every layer top the node passes. The march assumes
                     ' RES.EL falls with the node index and MyLayers(n).EL falls with n.
-                    If ((n + 1) <= nlayers) AndAlso MyW.RES.EL(myi) <= MyB.MyLayers(n + 1).EL Then
+                    Do While ((n + 1) <= nlayers) AndAlso MyW.RES.EL(myi) <= MyB.MyLayers(n + 1).EL
                         n = n + 1 ''increment the counter
-                    End If
+                    Loop
 
                     ' The guard on n + 1 already keeps n within the layer count. Min is only a
                     ' clamp.
@@ -298,9 +298,9 @@ Partial Module MOD_DeepCalculator
                         n = n
                     End If
 
-                    If (n + 1 <= nlayers) AndAlso MyW.RES.EL(myi) < MyB.MyLayers(n + 1).EL Then
+                    Do While (n + 1 <= nlayers) AndAlso MyW.RES.EL(myi) < MyB.MyLayers(n + 1).EL
                         n = n + 1 ''increment the counter
-                    End If
+                    Loop
 
                     n = Min(n, nlayers)
 
@@ -416,9 +416,9 @@ Partial Module MOD_DeepCalculator
                         n = n
                     End If
                     ' A node on a boundary takes the lower layer at its J end.
-                    If ((n + 1) <= nlayers) AndAlso MyW.RES.EL(myi) <= MyB.MyLayers(n + 1).EL Then
+                    Do While ((n + 1) <= nlayers) AndAlso MyW.RES.EL(myi) <= MyB.MyLayers(n + 1).EL
                         n = n + 1 ''increment the counter
-                    End If
+                    Loop
 
                     n = Min(n, nlayers)
                     If (MySoils(MyB.MyLayers(n).LayerIndx).SoilType = 1) Then
@@ -449,9 +449,9 @@ Partial Module MOD_DeepCalculator
                     If ((n + 1) <= nlayers) AndAlso (MyW.RES.EL(myi) < MyB.MyLayers(n).EL And MyW.RES.EL(myi) >= MyB.MyLayers(n + 1).EL) Then
                         n = n
                     End If
-                    If ((n + 1) <= nlayers) AndAlso MyW.RES.EL(myi) < MyB.MyLayers(n + 1).EL Then
+                    Do While ((n + 1) <= nlayers) AndAlso MyW.RES.EL(myi) < MyB.MyLayers(n + 1).EL
                         n = n + 1 ''increment the counter
-                    End If
+                    Loop
 
                     n = Min(n, nlayers)
 
