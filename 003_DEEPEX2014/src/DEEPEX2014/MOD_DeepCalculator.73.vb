@@ -56,9 +56,11 @@ Partial Module MOD_DeepCalculator
                     If SMASK + 1 <= NLayers Then
                         If MyW.RES.EL(L) < MyB.MyLayers(SMASK).EL And MyW.RES.EL(L) > MyB.MyLayers(SMASK + 1).EL Then SMASK = SMASK
                         ' The J value moves to the next layer when the node is at or below that
-                        ' layer's top. SMASK only increases, by at most one layer per node, so
+                        ' layer's top. SMASK only increases, past every layer top the node passes, so
                         ' nodes must run from top to bottom.
-                        If MyW.RES.EL(L) <= MyB.MyLayers(SMASK + 1).EL Then SMASK = SMASK + 1
+                        Do While SMASK + 1 <= NLayers AndAlso MyW.RES.EL(L) <= MyB.MyLayers(SMASK + 1).EL
+                            SMASK = SMASK + 1
+                        Loop
                     End If
 
                     SMASK = Min(SMASK, NLayers)
@@ -70,7 +72,9 @@ Partial Module MOD_DeepCalculator
                 For L = 0 To Nd
                     If SMASK + 1 <= NLayers Then
                         If MyW.RES.EL(L) < MyB.MyLayers(SMASK).EL And MyW.RES.EL(L) >= MyB.MyLayers(SMASK + 1).EL Then SMASK = SMASK
-                        If MyW.RES.EL(L) < MyB.MyLayers(SMASK + 1).EL Then SMASK = SMASK + 1
+                        Do While SMASK + 1 <= NLayers AndAlso MyW.RES.EL(L) < MyB.MyLayers(SMASK + 1).EL
+                            SMASK = SMASK + 1
+                        Loop
                     End If
 
                     SMASK = Min(SMASK, NLayers)
