@@ -302,6 +302,8 @@ Partial Module MOD_DeepCalculator
                             If MySoils(C).IsUndrained = True Then
                                 cJ = MySoils(C).Su / (FEP * sKps)
                                 FrJ = 0
+                            Else
+                                cJ = cJ / FJ
                             End If
                         Case enumUndrainedAnalysis.SuFi
                             FrJ = Math.Atan(Math.Tan(Soils(C).FRu * Math.PI / 180.0) / FEP)
@@ -414,6 +416,8 @@ Partial Module MOD_DeepCalculator
                             If MySoils(C).IsUndrained = True Then
                                 cJ = MySoils(C).Su / (sKps * FEP)
                                 FrI = 0
+                            Else
+                                cJ = cJ / FJ
                             End If
                         Case enumUndrainedAnalysis.SuFi
                             FrI = Math.Atan(Math.Tan(Soils(C).FRu * Math.PI / 180.0) / FEP)
@@ -532,6 +536,8 @@ Partial Module MOD_DeepCalculator
                             If MySoils(C).IsUndrained = True Then
                                 cJ = MySoils(C).Su / (FEP * sKps)
                                 FrJ = 0
+                            Else
+                                cJ = cJ / FJ
                             End If
                         Case enumUndrainedAnalysis.SuFi
                             FrJ = Math.Atan(Math.Tan(Soils(C).FRu * Math.PI / 180.0) / FEP)
@@ -646,6 +652,8 @@ Partial Module MOD_DeepCalculator
                             If MySoils(C).IsUndrained = True Then
                                 cJ = MySoils(C).Su / (sKps * FEP)
                                 FrI = 0
+                            Else
+                                cJ = cJ / FJ
                             End If
                         Case enumUndrainedAnalysis.SuFi
                             FrI = Math.Atan(Math.Tan(Soils(C).FRu * Math.PI / 180.0) / FEP)
