@@ -112,6 +112,8 @@ Partial Module MOD_DeepCalculator
                     c_new = (MySoils(MyB.MyLayers(1).LayerIndx).Su / (ConvCFactor * k1))
                     Fr_New = 0.0
                     UnconfinedCompression = True
+                  Else
+                    c_new = c_new / k2
                   End If
                 ' The reduced undrained case factors FRu by F_Su, not F_Fr. It does not set the
                 ' profile flag, so no strength profile adjustment follows.
@@ -244,6 +246,8 @@ Partial Module MOD_DeepCalculator
                   c_new = (MySoils(MyB.MyLayers(I).LayerIndx).Su / (k1 * ConvCFactor))
                   Fr_New = 0.0
                   MyUnodrainedBoring = True
+                Else
+                  c_new = c_new / k2
                 End If
               Case 3 'yes always at a reduced value
                 Fr_New = Math.Atan(Math.Tan(Soils(MyB.MyLayers(I).LayerIndx).FRu * Math.PI / 180) / k1)
@@ -342,6 +346,8 @@ Partial Module MOD_DeepCalculator
                   c_new = (MySoils(MyB.MyLayers(I).LayerIndx).Su / (ConvCFactor * k1))
                   Fr_New = 0.0
                   UnconfinedCompression = True
+                Else
+                  c_new = c_new / k2
                 End If
               Case 3 'yes always at a reduced value
                 Fr_New = Math.Atan(Math.Tan(Soils(MyB.MyLayers(I).LayerIndx).FRu * Math.PI / 180) / k1)
