@@ -202,6 +202,8 @@ Namespace DEEPEX2014
                                         C = MySoils(MyB.MyLayers(CurN).LayerIndx).Su / (pm * Conv)
                                         Fr = 0
                                         SuAdjust = True
+                                    Else
+                                        C /= Pp
                                     End If
                                 Case 3 ' c and fi from undrained properties
                                     Fr = [Math].Atan([Math].Tan(Soils(MyB.MyLayers(CurN).LayerIndx).FRu * [Math].PI / 180) / pm)
@@ -285,6 +287,8 @@ Namespace DEEPEX2014
                                         C = MySoils(MyB.MyLayers(CurN).LayerIndx).Su / (Conv * pm)
                                         Fr = 0
                                         SuAdjustI = True
+                                    Else
+                                        C /= Pp
                                     End If
                                 Case 3 ' c and fi from undrained properties
                                     Fr = [Math].Atan([Math].Tan(Soils(MyB.MyLayers(CurN).LayerIndx).FRu * [Math].PI / 180) / pm)
