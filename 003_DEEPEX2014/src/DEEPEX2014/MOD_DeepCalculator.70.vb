@@ -91,16 +91,15 @@ Partial Module MOD_DeepCalculator
 
 
                             MyW.SpRJ(i).SoilIndex(StageNo) = MyB.MyLayers(LayerCurrent).LayerIndx
-                            ' Assigns the whole gT, gD, e50, k and Ko members of SpLI(i) to
-                            ' SpRJ(i), not only the StageNo entry.
-                            MyW.SpRJ(i).gT = MyW.SpLI(i).gT
-                            MyW.SpRJ(i).gD = MyW.SpLI(i).gD
+                            ' Copies the StageNo entries of gT, gD, e50, k and Ko of SpLI(i) to SpRJ(i).
+                            MyW.SpRJ(i).gT(StageNo) = MyW.SpLI(i).gT(StageNo)
+                            MyW.SpRJ(i).gD(StageNo) = MyW.SpLI(i).gD(StageNo)
 
-                            MyW.SpRJ(i).e50 = MyW.SpLI(i).e50
-                            MyW.SpRJ(i).k = MyW.SpLI(i).k
+                            MyW.SpRJ(i).e50(StageNo) = MyW.SpLI(i).e50(StageNo)
+                            MyW.SpRJ(i).k(StageNo) = MyW.SpLI(i).k(StageNo)
 
                             MyW.SpRJ(i).OCR(0) = MyB.MyLayers(LayerCurrent).OCR
-                            MyW.SpRJ(i).Ko = MyW.SpLI(i).Ko
+                            MyW.SpRJ(i).Ko(StageNo) = MyW.SpLI(i).Ko(StageNo)
 
                             MyW.SpRI(i).Kx(StageNo) = MySoils(MyB.MyLayers(LayerCurrent).LayerIndx).Kz
                             MyW.SpRJ(i).Kx(StageNo) = MySoils(MyB.MyLayers(LayerCurrent).LayerIndx).Kz
@@ -114,7 +113,7 @@ Partial Module MOD_DeepCalculator
 
 
                             MyW.SpRI(i).OCR(0) = MyB.MyLayers(LayerCurrent).OCR
-                            MyW.SpRI(i).Ko = MyW.SpLI(i).Ko
+                            MyW.SpRI(i).Ko(StageNo) = MyW.SpLI(i).Ko(StageNo)
 
                             MyW.nPoissonI(i) = MySoils(MyB.MyLayers(LayerCurrent).LayerIndx).v
                             MyW.nPoissonJ(i) = MySoils(MyB.MyLayers(LayerCurrent).LayerIndx).v
