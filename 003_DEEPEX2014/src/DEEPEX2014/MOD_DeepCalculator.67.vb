@@ -161,12 +161,12 @@ Partial Module MOD_DeepCalculator
             End If
 
             MyW.SpLJ(MyI).SoilIndex(MyN) = MyB.MyLayers(1).LayerIndx
-            MyW.SpLJ(MyI).gT = MyW.SpLI(MyI).gT
-            MyW.SpLJ(MyI).gD = MyW.SpLI(MyI).gD
-            MyW.SpLJ(MyI).e50 = MyW.SpLI(MyI).e50
-            MyW.SpLJ(MyI).k = MyW.SpLI(MyI).k
+            MyW.SpLJ(MyI).gT(MyN) = MyW.SpLI(MyI).gT(MyN)
+            MyW.SpLJ(MyI).gD(MyN) = MyW.SpLI(MyI).gD(MyN)
+            MyW.SpLJ(MyI).e50(MyN) = MyW.SpLI(MyI).e50(MyN)
+            MyW.SpLJ(MyI).k(MyN) = MyW.SpLI(MyI).k(MyN)
             MyW.SpLJ(MyI).OCR(0) = MyB.MyLayers(1).OCR
-            MyW.SpLJ(MyI).Ko = MyW.SpLI(MyI).Ko
+            MyW.SpLJ(MyI).Ko(MyN) = MyW.SpLI(MyI).Ko(MyN)
             ' Poisson ratios are stored per node, not per stage, so each stage overwrites the
             ' values from the previous one.
             MyW.nPoissonI(MyI) = MySoils(MyB.MyLayers(1).LayerIndx).v
@@ -190,6 +190,7 @@ Partial Module MOD_DeepCalculator
       Case Is > 1
         I = 1
         For MyI = 0 To MyW.Nd
+          MyUnodrainedBoring = False
           'Establish new elevation
           If I + 1 <= MyNLayers Then
             Do While I + 1 <= MyNLayers AndAlso MyW.RES.EL(MyI) <= MyB.MyLayers(I + 1).EL
@@ -292,6 +293,7 @@ Partial Module MOD_DeepCalculator
         I = 1
 
         For MyI = 0 To MyW.Nd
+          UnconfinedCompression = False
           'Establish new elevation
           If I + 1 <= MyNLayers Then
             Do While I + 1 <= MyNLayers AndAlso MyW.RES.EL(MyI) < MyB.MyLayers(I + 1).EL
