@@ -480,6 +480,7 @@ CALC_EXTRACTION:
                 End If
 
             Catch EX2 As Exception
+                Throw
             End Try
 
             'RESET SUPPORT RESULTS
