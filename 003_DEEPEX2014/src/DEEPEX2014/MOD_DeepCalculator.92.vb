@@ -110,9 +110,10 @@ Partial Module MOD_DeepCalculator
                     x = residual(i).X
                 Next
             ElseIf residual.Count = 1 Then
-                result.SWCCline.Add(CalculateUnsatAtPoint(residual(0).X,
+                Dim ptSingle As PointF? = CalculateUnsatAtPoint(residual(0).X,
                                       groundPointsSorted,
-                                      residual, DS, MyN, MySoils, tempUserCode, P3, unsatSettings, result, gw))
+                                      residual, DS, MyN, MySoils, tempUserCode, P3, unsatSettings, result, gw)
+                If ptSingle.HasValue Then result.SWCCline.Add(ptSingle.Value)
             End If
 
             ' Remove any existing results for this stage
