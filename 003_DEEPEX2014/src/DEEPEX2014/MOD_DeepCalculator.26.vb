@@ -518,6 +518,8 @@ if0:
                                                DriveSingleAlpha, Alpha, ActiveSoilPressureSide, MyWinst, MyScratch, P3)
                                 MyAPcalc = True
                             Catch ex As Exception
+                                If MyScratch IsNot Nothing Then MyScratch.WriteMSG(TabL & "* FHWA pressure calculation failed for stage " & CStr(MyN) & ": " & ex.Message)
+                                MyXML.Add_SimpleText("FHWA pressure calculation failed: " & ex.Message & " Driving pressures for this stage may be incomplete.")
                             End Try
                         Case 14 'AASHTO Temp Works
                             Try
@@ -526,6 +528,8 @@ if0:
                                                DriveSingleAlpha, Alpha, ActiveSoilPressureSide, MyWinst, MyScratch, P3)
                                 MyAPcalc = True
                             Catch ex As Exception
+                                If MyScratch IsNot Nothing Then MyScratch.WriteMSG(TabL & "* AASHTO temporary works pressure calculation failed for stage " & CStr(MyN) & ": " & ex.Message)
+                                MyXML.Add_SimpleText("AASHTO temporary works pressure calculation failed: " & ex.Message & " Driving pressures for this stage may be incomplete.")
 
                             End Try
                         Case 7 'AA
@@ -535,6 +539,8 @@ if0:
                                                       DriveSingleAlpha, Alpha, MyWinst, MyScratch, P3)
                                 MyAPcalc = True
                             Catch ex As Exception
+                                If MyScratch IsNot Nothing Then MyScratch.WriteMSG(TabL & "* Adaptive apparent pressure calculation failed for stage " & CStr(MyN) & ": " & ex.Message)
+                                MyXML.Add_SimpleText("Adaptive apparent pressure calculation failed: " & ex.Message & " Driving pressures for this stage may be incomplete.")
                             End Try
                         Case 10 'German EAB, a simplified approach that may combine anchoring into driving pressures
                             Try
@@ -542,6 +548,8 @@ if0:
                                 MyEAB.Analyze(MyW, Windex, ActiveSoilPressureSide, MyN, DS, MyST, tempEchoStr, DriveSingleAlpha, Alpha, MyXML, MySoils, MyWinst, P3.Soils, P3)
                                 MyAPcalc = True
                             Catch ex As Exception
+                                If MyScratch IsNot Nothing Then MyScratch.WriteMSG(TabL & "* EAB pressure calculation failed for stage " & CStr(MyN) & ": " & ex.Message)
+                                MyXML.Add_SimpleText("EAB pressure calculation failed: " & ex.Message & " Driving pressures for this stage may be incomplete.")
                             End Try
                         Case 11 'WMATA empirical
                             WMATA_METHODS.SetEarthPressures(MyN, MyW, DS, Windex, MyST, MyXML, P3.WallSections, ActiveSoilPressureSide, MySoils, MyWinst, P3)
