@@ -109,12 +109,12 @@ Partial Module MOD_DeepCalculator
         ElseIf LayersLeft > 1 Then  'multiple layers
             dLayr = 1
             For i = 1 To MyW.SvTL.GetUpperBound(0)
-                If dLayr + 1 <= MyB.Nlayers Then
-                    ' The layer index moves down at most one layer per node and never moves back
-                    ' up. This relies on nodes running top to bottom and layers being listed in
-                    ' the same order. MyLayers is read from index 1.
-                    If MyW.RES.EL(i) < MyB.MyLayers(dLayr + 1).EL Then dLayr = dLayr + 1
-                End If
+                ' The layer index moves down past every layer top above the node and never moves
+                ' back up. This relies on nodes running top to bottom and layers being listed in
+                ' the same order. MyLayers is read from index 1.
+                Do While dLayr + 1 <= MyB.Nlayers AndAlso MyW.RES.EL(i) < MyB.MyLayers(dLayr + 1).EL
+                    dLayr = dLayr + 1
+                Loop
                 dLayr = Math.Min(dLayr, MyB.Nlayers)
                 If MyW.RES.EL(i) <= myLeftGWT_el Then FacGam = MySoils(MyB.MyLayers(dLayr).LayerIndx).gt / FacConv Else FacGam = MySoils(MyB.MyLayers(dLayr).LayerIndx).gd / FacConv
                 If MyW.RES.EL(i) < MyST.SurfaceL(LsurfIndx).Y Then  'for points that are buried
@@ -174,9 +174,9 @@ Partial Module MOD_DeepCalculator
             dLayr = 1
             For i = 1 To MyW.Nd()    'do the vertical stress calculation in this layer (if below GWT, consider water unit weight)
                 MyW.SvTR(i, MyN) = 0
-                If dLayr + 1 <= MyB.Nlayers Then
-                    If MyW.RES.EL(i) < MyB.MyLayers(dLayr + 1).EL Then dLayr = dLayr + 1
-                End If
+                Do While dLayr + 1 <= MyB.Nlayers AndAlso MyW.RES.EL(i) < MyB.MyLayers(dLayr + 1).EL
+                    dLayr = dLayr + 1
+                Loop
                 dLayr = Math.Min(dLayr, MyB.Nlayers)
                 If MyW.RES.EL(i) <= myRightGWT_el Then FacGam = MySoils(MyB.MyLayers(dLayr).LayerIndx).gt / FacConv Else FacGam = MySoils(MyB.MyLayers(dLayr).LayerIndx).gd / FacConv
                 If MyW.RES.EL(i) < MyST.SurfaceR(RsurfIndx).Y Then  'for points that are buried
@@ -394,9 +394,9 @@ Partial Module MOD_DeepCalculator
         ElseIf LayersLeft > 1 Then  'multiple layers
             dLayr = 1
             For i = 1 To MyW.SvTL.GetUpperBound(0)
-                If dLayr + 1 <= MyB.Nlayers Then
-                    If MyW.RES.EL(i) < MyB.MyLayers(dLayr + 1).EL Then dLayr = dLayr + 1
-                End If
+                Do While dLayr + 1 <= MyB.Nlayers AndAlso MyW.RES.EL(i) < MyB.MyLayers(dLayr + 1).EL
+                    dLayr = dLayr + 1
+                Loop
                 dLayr = Math.Min(dLayr, MyB.Nlayers)
                 If MyW.RES.EL(i) <= myLeftGWT_el Then FacGam = MySoils(MyB.MyLayers(dLayr).LayerIndx).gt / FacConv Else FacGam = MySoils(MyB.MyLayers(dLayr).LayerIndx).gd / FacConv
                 If MyW.RES.EL(i) < MyST.SurfaceL(LsurfIndx).Y Then  'for points that are buried
