@@ -59,11 +59,11 @@ Partial Module MOD_DeepCalculator
             k = 1
             For i = 1 To MyW.Nd
                 MyW.SvTR(i, MyN) = 0
-                ' MyLayers(k + 1).EL is the top of the next layer. k moves on by at most one layer
-                ' per result point.
-                If k + 1 <= MyB.Nlayers Then
-                    If MyW.RES.EL(i) < MyB.MyLayers(k + 1).EL Then k += 1
-                End If
+                ' MyLayers(k + 1).EL is the top of the next layer. k moves past every layer top
+                ' the result point lies below, so a layer thinner than the node spacing is passed.
+                Do While k + 1 <= MyB.Nlayers AndAlso MyW.RES.EL(i) < MyB.MyLayers(k + 1).EL
+                    k += 1
+                Loop
 
                 k = Math.Min(k, MyB.Nlayers)
                 If MyW.RES.EL(i) <= yS Then
