@@ -433,7 +433,7 @@ DONE_iex:
             Dim OverturningM As Double
 
             If MyST.Use_FS_ROT = True Then
-                OverturningM = AREA_ROT * MyW.RES.EL(CInt(i_ToeSprt(nToeSprt) - MyST.WallBottomActive))
+                OverturningM = AREA_ROT * (MyW.RES.EL(i_ToeSprt(nToeSprt)) - MyST.WallBottomActive)
                 MyST.ToeFSrot = FS_Toe_MULTI(MyN, MyW, MyST, DR_Side, i_ToeSprt(nToeSprt), lvi, MyW.RES.EL(MyW.RES.iExc(MyN)), Fres, TempUserCode.S(SoilCase1).F_WaterDR, TempUserCode.S(SoilCase1).F_WaterRES, UseNetWater, MyST.ToeFSrot_Mdr, MyST.ToeFSrot_Mres, 0d, EchoString, MySpaceS, OptRecordXML, MyXML, bOppositeDirection, MyWi, DS.ProjectInfo, OverturningM)
             End If
 
