@@ -176,9 +176,9 @@ Partial Module MOD_DeepCalculator
 						If MyW.RES.EL(I) < MyB.MyLayers(NumLayers).EL And MyW.RES.EL(I) > MyB.MyLayers(NumLayers + 1).EL Then
 							NumLayers = NumLayers ' Nothing lower so
 						End If
-						If MyW.RES.EL(I) <= MyB.MyLayers(NumLayers + 1).EL Then
+						Do While NumLayers + 1 <= N AndAlso MyW.RES.EL(I) <= MyB.MyLayers(NumLayers + 1).EL
 							NumLayers = NumLayers + 1
-						End If
+						Loop
 					End If
 					NumLayers = System.Math.Min(NumLayers, N)
 
@@ -257,9 +257,9 @@ Partial Module MOD_DeepCalculator
 						If MyW.RES.EL(I) < MyB.MyLayers(NumLayers).EL And MyW.RES.EL(I) >= MyB.MyLayers(NumLayers + 1).EL Then
 							NumLayers = NumLayers   ' Nothing lower so'
 						End If
-						If MyW.RES.EL(I) < MyB.MyLayers(NumLayers + 1).EL Then
+						Do While NumLayers + 1 <= N AndAlso MyW.RES.EL(I) < MyB.MyLayers(NumLayers + 1).EL
 							NumLayers = NumLayers + 1
-						End If
+						Loop
 					End If
 					NumLayers = System.Math.Min(NumLayers, N)
 
@@ -455,9 +455,9 @@ Partial Module MOD_DeepCalculator
 						If MyW.RES.EL(I) < MyB.MyLayers(NumLayers).EL And MyW.RES.EL(I) > MyB.MyLayers(NumLayers + 1).EL Then
 							NumLayers = NumLayers ' Nothing lower so
 						End If
-						If MyW.RES.EL(I) <= MyB.MyLayers(NumLayers + 1).EL Then
+						Do While NumLayers + 1 <= N AndAlso MyW.RES.EL(I) <= MyB.MyLayers(NumLayers + 1).EL
 							NumLayers = NumLayers + 1
-						End If
+						Loop
 					End If
 					NumLayers = System.Math.Min(NumLayers, N)
 
@@ -532,9 +532,9 @@ Partial Module MOD_DeepCalculator
 						If MyW.RES.EL(I) < MyB.MyLayers(NumLayers).EL And MyW.RES.EL(I) >= MyB.MyLayers(NumLayers + 1).EL Then
 							NumLayers = NumLayers   ' Nothing lower so'
 						End If
-						If MyW.RES.EL(I) < MyB.MyLayers(NumLayers + 1).EL Then
+						Do While NumLayers + 1 <= N AndAlso MyW.RES.EL(I) < MyB.MyLayers(NumLayers + 1).EL
 							NumLayers = NumLayers + 1
-						End If
+						Loop
 					End If
 					NumLayers = System.Math.Min(NumLayers, N)
 
