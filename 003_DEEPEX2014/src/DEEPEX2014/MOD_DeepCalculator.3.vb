@@ -290,9 +290,9 @@ Partial Module MOD_DeepCalculator
                                   "u", "water.L",
                                    Math.Round(MyW.SvL(i, MyN), 3), DS.ProjectInfo.UnitS)
                 End If
-                ' From here LsurfIndx no longer points into SurfaceL. It holds the last reported
-                ' left soil index, so a sample is written each time the left soil changes and once
-                ' more at the bottom node.
+                ' LsurfIndx no longer points into SurfaceL: it starts at the top node's soil index
+                ' and holds the last reported left soil index, so a sample is written each time the
+                ' left soil changes and once more at the bottom node.
                 LsurfIndx = MyW.SpLJ(i).SoilIndex(MyN)
             End If
 
