@@ -450,9 +450,9 @@ Partial Module MOD_DeepCalculator
         Dim indexUP = LayerIndexAtEL(B, Math.Min(o.z, zSUR))
         Dim indexDown = LayerIndexAtEL(B, Math.Min(o.z - o.L, zSUR))
         Dim ELB = o.z - o.L
-        ' Collects the interval tops in falling order between the column top and max(column
-        ' bottom, z). Repeated elevations are skipped so no interval has zero thickness. ii(k) is
-        ' the soil of the interval under xx(k).
+        ' Collects the interval tops in falling order between the column top (or the surface,
+        ' if lower) and max(column bottom, z). Repeated elevations are skipped so no interval has
+        ' zero thickness. ii(k) is the soil of the interval under xx(k).
         For i = indexUP To indexDown
             Dim EL = Math.Min(B.MyLayers(i).EL, Math.Min(o.z, zSUR))
             If EL >= z And EL > ELB Then
