@@ -581,6 +581,7 @@ SidePresRESw, Elpass, -1, DR_Side, WaterFDR, WaterFRES, UseNetWaterMethodB, UseT
                 MyXML.Add_SimpleEqual("M", "res", Math.Round(M1, MyI.RoundM), MyI.UnitM & " (resisting moment below pivot point)")
                 MyXML.Add_SimpleEqual("M", "dr.top", Math.Round(MtopDR, MyI.RoundM), MyI.UnitM & "(moment above pivot point)")
                 MyXML.Add_TwoParameterAdd("M", "drive", "M", "dr", "M", "dr.top", Math.Round(Mdrive, MyI.RoundM), MyI.UnitM & " (total driving moment)")
+                If AdditionalResistingMoment <> 0 Then MyXML.Add_TwoParameterAdd("M", "res.total", "M", "res", "M", "res.base", Math.Round(Mresist, MyI.RoundM), MyI.UnitM & " (total resisting moment)")
             End If
 
             If M1DR <> 0 Then
@@ -588,7 +589,7 @@ SidePresRESw, Elpass, -1, DR_Side, WaterFDR, WaterFRES, UseNetWaterMethodB, UseT
                 FSrot = Math.Abs(Mresist / Mdrive)
 
                 tempECHO &= MySpaceS & "*    Moment based wall embedment safety factor FSrotation = Mres/Mdr = " & Math.Round(FSrot, 3) & vbNewLine
-                If OptReportXML = True Then MyXML.Add_TwoParameterFraction("FS", "rotation", "M", "res", "M", "drive", Math.Round(FSrot, 3), " (rotational safety factor)")
+                If OptReportXML = True Then MyXML.Add_TwoParameterFraction("FS", "rotation", "M", If(AdditionalResistingMoment <> 0, "res.total", "res"), "M", "drive", Math.Round(FSrot, 3), " (rotational safety factor)")
             ElseIf M1DR = 0 And M1 <> 0 Then
                 ' 1000 is a sentinel: a stage with no driving moment can then never govern the
                 ' minimum safety factor.
