@@ -646,7 +646,7 @@ Startover:
                             Mmod_span(i) = -MyST.WallBeam_NegativeMomentPercent * Lmar_span(i) / 100
                         Next i
                         ' The top support keeps its cantilever moment instead of the percentage
-                        ' value. Mmod_span(EmbedCount + 1) stays 0 at the fixity node.
+                        ' value. Mmod_span(j) stays 0 at the fixity node.
                         Mmod_span(0) = M1(NEC_I(0))
 
                         Array_Copy(M1, TempM1, -1)
