@@ -172,7 +172,7 @@ Partial Module MOD_DeepCalculator
         Dim cos_wall As Double
         cos_wall = 1.0R / ReturnWallInclinedCosSine(MyWinst)
 
-        ' When i2 is below i1, the loop reads EL(i + 1), up to EL(i1).
+        ' When i2 is above i1 (a smaller index), the loop runs upward and reads EL(i + 1), up to EL(i1).
         If i2 < i1 Then  ' to DOWN
             For i = i1 - 1 To i2 Step -1
                 DELL = (MyW.RES.EL(i) - MyW.RES.EL(i + 1)) * cos_wall
