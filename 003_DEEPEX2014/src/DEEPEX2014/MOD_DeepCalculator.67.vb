@@ -106,7 +106,7 @@ Partial Module MOD_DeepCalculator
                   ' the profile adjustment when profiles exist.
                   UnconfinedCompression = True
                 ' This applies only to layers flagged IsUndrained. Other layers keep the friction
-                ' angle and the cohesion set above.
+                ' angle and take the cohesion divided by F_C, as in case 0.
                 Case 2 'check first
                   If MySoils(MyB.MyLayers(1).LayerIndx).IsUndrained Then
                     c_new = (MySoils(MyB.MyLayers(1).LayerIndx).Su / (ConvCFactor * k1))
@@ -240,7 +240,7 @@ Partial Module MOD_DeepCalculator
                 Fr_New = 0.0
                 c_new = (MySoils(MyB.MyLayers(I).LayerIndx).Su / (k1 * ConvCFactor))
                 ' The J pass uses its own flag for the profile adjustment. Like the I-pass flag,
-                ' it is not cleared between nodes.
+                ' it is cleared at every node.
                 MyUnodrainedBoring = True
               Case 2 'check first
                 If MySoils(MyB.MyLayers(I).LayerIndx).IsUndrained Then
@@ -282,8 +282,7 @@ Partial Module MOD_DeepCalculator
           MyW.SpLJ(MyI).Kx(MyN) = MySoils(MyB.MyLayers(I).LayerIndx).Kz
           MyW.nPoissonJ(MyI) = MySoils(MyB.MyLayers(I).LayerIndx).v
           If DoUseSuProfiles Then
-            ' With profiles present, every node after the first undrained node is adjusted,
-            ' including nodes in other layers.
+            ' With profiles present, only nodes that took Su above are adjusted.
             If MyUnodrainedBoring Then AdjustForSoilSpringSuProfiles(MyW.SpLJ(MyI), MySoils(MyB.MyLayers(I).LayerIndx), MyB.MyLayers(I).LayerIndx, MyN, MyB, DS, MyW.RES.EL(MyI), SUPROFS, k1)
           End If
 
