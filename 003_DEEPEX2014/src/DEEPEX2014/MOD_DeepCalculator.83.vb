@@ -680,7 +680,7 @@ Partial Module MOD_DeepCalculator
                     ElseIf Windex = 1 Then
                         Msg1 = "Completed Conventional analysis, Right wall, Stage No. " & MyN.ToString & ", name: " & MyST.Name & vbCrLf
                     Else
-                        Msg1 = "Completed Conventional analysis, wall " & Windex & "  Stage No. " & MyN.ToString & ", name: " & MyST.Name & vbCrLf
+                        Msg1 = "Completed Conventional analysis, wall " & Windex & ", Stage No. " & MyN.ToString & ", name: " & MyST.Name & vbCrLf
                     End If
                 End If
                 If MyScratch IsNot Nothing Then
