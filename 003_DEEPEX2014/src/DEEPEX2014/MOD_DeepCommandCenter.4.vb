@@ -830,12 +830,9 @@ Partial Module MOD_DeepCommandCenter
                 If DS.Staging(MyWallIndex).MyWall.UseRT_Wall Then
                 End If
 
-                ' Only layers no higher than the upper elevation are added.
-                If MyY <= _top Then
-                    ' The nSectionCur argument is 0; AddNewMSEreinforcement takes the stage count
-                    ' and units from DS.
-                    Call AddNewMSEreinforcement(MySPR, MyX, MyY, MyX2, MyY2, Lfix, 0, MyWallIndex, MyWallIndexEnd, StageCur, DS, P3, TYP)
-                End If
+                ' The nSectionCur argument is 0; AddNewMSEreinforcement takes the stage count
+                ' and units from DS.
+                Call AddNewMSEreinforcement(MySPR, MyX, MyY, MyX2, MyY2, Lfix, 0, MyWallIndex, MyWallIndexEnd, StageCur, DS, P3, TYP)
             Next MyY
 
 
