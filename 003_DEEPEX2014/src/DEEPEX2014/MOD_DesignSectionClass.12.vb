@@ -170,8 +170,8 @@ Partial Module MOD_DesignSectionClass
 
 			If FindProjectionPointToLine(Me.Staging(0).MyWall.Y, Me.Staging(0).MyWall.X, Phi, x1, y1, XPROJ, YPROJ) Then
 				' The local x is the first wall's X plus or minus the distance to the projected point,
-				' depending on the side. For example, wall X = 10 and a projection 3 units away on
-				' the larger-x side give 13.
+				' depending on the side. For example, wall X = 10 and a projection 3 units away ahead
+				' along the section axis (cos Phi) give 13, and 3 units behind give 7.
 				If (XPROJ - Me.Staging(0).MyWall.X) * Math.Cos(Phi) < 0 Then
 					Return Me.Staging(0).MyWall.X - Math.Sqrt((XPROJ - Me.Staging(0).MyWall.X) ^ 2 + (YPROJ - Me.Staging(0).MyWall.Y) ^ 2)
 				End If
