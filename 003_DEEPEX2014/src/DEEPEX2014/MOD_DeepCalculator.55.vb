@@ -581,7 +581,10 @@ SidePresRESw, Elpass, -1, DR_Side, WaterFDR, WaterFRES, UseNetWaterMethodB, UseT
                 MyXML.Add_SimpleEqual("M", "res", Math.Round(M1, MyI.RoundM), MyI.UnitM & " (resisting moment below pivot point)")
                 MyXML.Add_SimpleEqual("M", "dr.top", Math.Round(MtopDR, MyI.RoundM), MyI.UnitM & "(moment above pivot point)")
                 MyXML.Add_TwoParameterAdd("M", "drive", "M", "dr", "M", "dr.top", Math.Round(Mdrive, MyI.RoundM), MyI.UnitM & " (total driving moment)")
-                If AdditionalResistingMoment <> 0 Then MyXML.Add_TwoParameterAdd("M", "res.total", "M", "res", "M", "res.base", Math.Round(Mresist, MyI.RoundM), MyI.UnitM & " (total resisting moment)")
+                If AdditionalResistingMoment <> 0 Then
+                    MyXML.Add_SimpleEqual("M", "res.base", Math.Round(Math.Abs(AdditionalResistingMoment), MyI.RoundM), MyI.UnitM & " (base resistance moment)")
+                    MyXML.Add_TwoParameterAdd("M", "res.total", "M", "res", "M", "res.base", Math.Round(Mresist, MyI.RoundM), MyI.UnitM & " (total resisting moment)")
+                End If
             End If
 
             If M1DR <> 0 Then
