@@ -671,7 +671,7 @@ Startover:
                         MyXML.Add_FractionTwoByOne("CALTRANS advanced options M", "span", "w", "", "", "L", "", "2", Math.Round(MyST.CALTRANS_Settings.WLbyVAL, 3), "", "", " adjusted simple span bending", "")
                         ' The loop stops at 1, so the span from the top support to the second
                         ' support is not scaled.
-                        For i = EmbedCount To 1 Step -1
+                        For i = j - 1 To 1 Step -1
                             For k = NEC_I(i + 1) To NEC_I(i) Step -1
                                 M1(k) *= Val
                             Next k
