@@ -38,18 +38,23 @@ Public Class Mends106DTests
 
     <Fact>
     Public Sub MomentPlacedUpFromTheLowestNodeMatchesTheOnePlacedDown()
-        ' nodes at 10, 8 and 5 under a shear of 4: down from the top -8 and -20; placed back up
-        ' from -20 it is -8 and 0 again (it took the element above each node, -28, and read the
-        ' elevation above node 0, an index error)
+        ' nodes at 10, 8 and 5, a load rising with depth (0, 2, 5) and a top shear of 4 (6 at
+        ' node 1, 16.5 above node 2): down from the top -9.333 and -40.833; placed back up from
+        ' -40.833 it is -9.333 and 0 again (it took the element above each node and read the
+        ' elevation above node 0, an index error, and it took each load's moment about the far
+        ' node: -4.833 at node 1)
         Dim W = Wall(10.0, 8.0, 5.0)
         Dim Winst As New MOD_WallTemplate.WallInstance
-        Dim V As Double() = {4.0, 4.0, 4.0}, q(2) As Double, QL(2) As Double
+        Dim Vi As Double() = {0.0, 6.0, 16.5}, Vj As Double() = {4.0, 6.0, 0.0}, QL(2) As Double
+        Dim wi As Double() = {0.0, 2.0, 5.0}, wj As Double() = {0.0, 2.0, 0.0}
         Dim Down(2) As Double
-        MOD_DeepCalculator.Place_MomentFromNodeToNode(0, W, Down, V, V, q, q, QL, 0, 2, Winst)
-        Assert.Equal({0.0, -8.0, -20.0}, Down)
-        Dim Up As Double() = {0.0, 0.0, -20.0}
-        MOD_DeepCalculator.Place_MomentFromNodeToNode(0, W, Up, V, V, q, q, QL, 2, 0, Winst)
-        Assert.Equal(Down, Up)
+        MOD_DeepCalculator.Place_MomentFromNodeToNode(0, W, Down, Vi, Vj, wi, wj, QL, 0, 2, Winst)
+        Assert.Equal(-9.3333, Down(1), 4)
+        Assert.Equal(-40.8333, Down(2), 4)
+        Dim Up As Double() = {0.0, 0.0, Down(2)}
+        MOD_DeepCalculator.Place_MomentFromNodeToNode(0, W, Up, Vi, Vj, wi, wj, QL, 2, 0, Winst)
+        Assert.Equal(Down(1), Up(1), 9)
+        Assert.Equal(0.0, Up(0), 9)
     End Sub
 
     <Fact>

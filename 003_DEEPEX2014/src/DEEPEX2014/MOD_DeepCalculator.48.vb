@@ -176,7 +176,7 @@ Partial Module MOD_DeepCalculator
         If i2 < i1 Then  ' to DOWN
             For i = i1 - 1 To i2 Step -1
                 DELL = (MyW.RES.EL(i) - MyW.RES.EL(i + 1)) * cos_wall
-                M1(i) = M1(i + 1) - 0.5 * wj(i) * DELL ^ 2 - (wi(i + 1) - wj(i)) * DELL ^ 2 / 6 + Vi(i + 1) * DELL
+                M1(i) = M1(i + 1) - 0.5 * wi(i + 1) * DELL ^ 2 - (wj(i) - wi(i + 1)) * DELL ^ 2 / 6 + Vi(i + 1) * DELL
 
             Next
             Return M1(i2)
