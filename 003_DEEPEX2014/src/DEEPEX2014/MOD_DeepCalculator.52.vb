@@ -672,18 +672,16 @@ Start:
         If SP_A_Count > j Then
 
             For i = 0 To j
-                For iForExc = 0 To IsSpanM1
-                    If SpIndex(iForExc) = TempSpInd(i) Then
-                        X1 = MyW.RES.EL(SpIndex(iForExc))
+                Dim iSp As Integer = Array.IndexOf(SpIndex, TempSpInd(i), 0, IsSpanM1 + 1)
+                If iSp < 0 Then Continue For
+                X1 = MyW.RES.EL(SpIndex(iSp))
 
-                        For K = 0 To SPeliSort(i)
-                            ' The node's reaction is split equally among its supports. For example, 90
-                            ' over 3 supports gives 30 each.
-                            X2 = Gm1(iForExc) / (SPeliSort(i) + 1)
-                            Place_SupportReaction(MyN, MySP(CInt(SPeliSort_Index(i, K))), MyW.S, X2, DR_Side,
-                                                  Windex, OptRecordXML, MyXML, FSeffectActions, Winst, DS.ProjectInfo)
-                        Next
-                    End If
+                For K = 0 To SPeliSort(i)
+                    ' The node's reaction is split equally among its supports. For example, 90
+                    ' over 3 supports gives 30 each.
+                    X2 = Gm1(iSp) / (SPeliSort(i) + 1)
+                    Place_SupportReaction(MyN, MySP(CInt(SPeliSort_Index(i, K))), MyW.S, X2, DR_Side,
+                                          Windex, OptRecordXML, MyXML, FSeffectActions, Winst, DS.ProjectInfo)
                 Next
             Next
         End If
