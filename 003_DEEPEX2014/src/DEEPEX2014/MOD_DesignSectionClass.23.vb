@@ -76,15 +76,23 @@ Partial Module MOD_DesignSectionClass
             DIST = Node_DistancePlan(Nmid, NB1)
 
             DSlineNodes.Add(New NODE() With {.X = NB1.X, .Y = NB1.Y, .Z = NB1.Z, .Name = "NP0"})
+            Dim IntNear As UtilityIntersectionTemp = IntList(0)
+            Dim SegNear = IntList(0).Itms(0)
+            Dim PtNear As Integer = 0
             ' DSlineNodes(0) ends up as the crossing node closest in plan to the midpoint of NL1
             ' and NL2. The wall is placed there.
             For Each Ints In IntList
                 For Each mySegInt In Ints.Itms
+                    Dim iNb As Integer = -1
                     For Each Nb In mySegInt.N
+                        iNb += 1
                         DX = Node_DistancePlan(Nmid, Nb)
                         If DX < DIST Then
                             DIST = DX
                             Copy_Node3D(Nb, DSlineNodes(0))
+                            IntNear = Ints
+                            SegNear = mySegInt
+                            PtNear = iNb
                         End If
                     Next
                 Next
@@ -212,15 +220,15 @@ Partial Module MOD_DesignSectionClass
                 ' Any failure while finding the geo section or boring is swallowed. W stays
                 ' Nothing and the surface lines are built without a boring.
                 Try
-                    GeoSectionToUse = CrossSectionPlan.GetFromTag(IntList(0).GeoSectionTag, P3.GeoSections)
+                    GeoSectionToUse = CrossSectionPlan.GetFromTag(IntNear.GeoSectionTag, P3.GeoSections)
                     If Not GeoSectionToUse Is Nothing Then
-                        L1 = P3.EmbankmentLines(IntList(0).ItemIndex)
-                        itmN = L1.Items(IntList(0).Itms(0).ItemIndex)
-                        ppp = itmN.GetPlanLengthAtPointIndex(IntList(0).Itms(0).Itms(0))
+                        L1 = P3.EmbankmentLines(IntNear.ItemIndex)
+                        itmN = L1.Items(SegNear.ItemIndex)
+                        ppp = itmN.GetPlanLengthAtPointIndex(SegNear.Itms(PtNear))
                         ' ppp is the station along the embankment item at the wall location. It is
                         ' the item length up to the intersection point plus the plan distance from
                         ' that point to the wall.
-                        ppp += Node_DistancePlan(New sNodeCl With {.x = DS.Staging(0).MyWall.X, .y = DS.Staging(0).MyWall.Y}, itmN.Items(IntList(0).Itms(0).Itms(0)).N1)
+                        ppp += Node_DistancePlan(New sNodeCl With {.x = DS.Staging(0).MyWall.X, .y = DS.Staging(0).MyWall.Y}, itmN.Items(SegNear.Itms(PtNear)).N1)
 
                         W = GeoSectionToUse.GenerateBoringAtX(ppp)
                     End If
@@ -382,7 +390,7 @@ Partial Module MOD_DesignSectionClass
                                                                 LLT.PT(1).X = Find_xVALinBetweenY(ELwaterLeft, myPTS(0), myPTS(1))
                                                                 LLT.PT(1).Y = ELwaterLeft
 
-                                                                If ELwaterRight <= myPTS(2).Y And ELwaterLeft >= myPTS(3).Y Then
+                                                                If ELwaterRight <= myPTS(2).Y And ELwaterRight >= myPTS(3).Y Then
                                                                     LLT.PT(2).X = Find_xVALinBetweenY(ELwaterRight, myPTS(2), myPTS(3))
                                                                     LLT.PT(2).Y = ELwaterRight
                                                                     LLT.PT(3).X = DS.Staging(0).S(Istage).GetRightXLimit()
@@ -400,7 +408,7 @@ Partial Module MOD_DesignSectionClass
                                                                 DS.Staging(0).S(Istage).Water.Type = 2
                                                             End If
                                                         Else
-                                                            If ELwaterRight <= myPTS(2).Y And ELwaterLeft >= myPTS(3).Y Then
+                                                            If ELwaterRight <= myPTS(2).Y And ELwaterRight >= myPTS(3).Y Then
                                                                 Dim LLT As New SurfaceLine
                                                                 ReDim LLT.PT(3)
                                                                 LLT.PT(0).X = DS.Staging(0).S(Istage).SurfaceL(0).X
@@ -411,7 +419,7 @@ Partial Module MOD_DesignSectionClass
                                                                     LLT.PT(1).X = Find_xVALinBetweenY(ELwaterLeft, myPTS(0), myPTS(1))
                                                                 Else
                                                                     LLT.PT(0).Y = Math.Max(ELwaterLeft, myPTS(0).Y)
-                                                                    LLT.PT(1).X = myPTS(1).X
+                                                                    LLT.PT(1).X = myPTS(0).X
                                                                     LLT.PT(1).Y = Math.Max(ELwaterLeft, myPTS(0).Y)
                                                                 End If
                                                                 LLT.PT(2).X = Find_xVALinBetweenY(ELwaterRight, myPTS(2), myPTS(3))
