@@ -236,7 +236,8 @@ Partial Module MOD_DesignSectionClass
                 For myWall = 0 To N
                     .Staging(myWall).MyWall.X = myList(k + 1)
                     .Staging(myWall).MyWall.MyWallIndex = 0
-                    .Staging(myWall).MyWall.Y = CDbl(.Staging(myWall).MyWall.L = 1 / 2)
+                    .Staging(myWall).MyWall.L = 1 / 2
+                    .Staging(myWall).MyWall.Y = .Staging(myWall).MyWall.L
                     For st = 0 To .GetNumberOfStages
                         ' Each stage starts with two left points, from the section's left edge to
                         ' the wall X, and two right points, from the far face of the wall to the
@@ -419,7 +420,7 @@ Partial Module MOD_DesignSectionClass
                                                 ' This is the X where the left slope reaches the
                                                 ' water level, so the water meets the slope face.
                                                 MYL.PT(1).X = Find_xVALinBetweenY(ELwaterLeft, PTS(0), PTS(1)) : MYL.PT(1).Y = ELwaterLeft
-                                                If ELwaterRight <= PTS(2).Y And ELwaterLeft >= PTS(3).Y Then
+                                                If ELwaterRight <= PTS(2).Y And ELwaterRight >= PTS(3).Y Then
                                                     MYL.PT(2).X = Find_xVALinBetweenY(ELwaterRight, PTS(2), PTS(3)) : MYL.PT(2).Y = ELwaterRight
                                                     MYL.PT(3).X = .Staging(0).S(iStage).GetRightXLimit : MYL.PT(3).Y = ELwaterRight
                                                 Else
@@ -435,7 +436,7 @@ Partial Module MOD_DesignSectionClass
                                             End If
 
                                         Else
-                                            If ELwaterRight <= PTS(2).Y And ELwaterLeft >= PTS(3).Y Then
+                                            If ELwaterRight <= PTS(2).Y And ELwaterRight >= PTS(3).Y Then
                                                 Dim MYL As New ModBorings.SurfaceLine
                                                 ReDim MYL.PT(3)
                                                 MYL.PT(0).X = .Staging(0).S(iStage).SurfaceL(0).X
