@@ -426,7 +426,6 @@ LABEL_EXIT:
                         V(2, ci) = Math.Round(Staging(Windex).S(i).FS_Bearing_MSE, 3)
                         V(3, ci) = Math.Round(Staging(Windex).S(i).FS_ROT_MSE, 3)
                     Else
-                        V(1, ci) = "-"
                         V(2, ci) = "-"
                         V(3, ci) = "-"
                     End If
@@ -524,7 +523,7 @@ LABEL_EXIT:
                     Stg.MyWall.X = xINS
                     Stg.MyWall.Top = zSUR
 
-                    Dim wth As Double = Me.GetWallSection(wLN, P3).GetSectionWidth
+                    Dim wth As Double = Me.GetWallSection(wL, P3).GetSectionWidth
                     w2 = xINS + wth
                     Dim NSTG As Integer = Me.GetNumberOfStages
                     For i = 0 To NSTG
@@ -536,8 +535,8 @@ LABEL_EXIT:
                         PassPointListToRightSurface(Me.Staging(wL).S(i), VinitL)
                         PassPointListToLeftSurface(Me.Staging(wR).S(i), VinitR)
 
-                        Me.Staging(wLN).S(i).Water.Z = Staging(wL).S(i).Water.Zexc
-                        Me.Staging(wLN).S(i).Water.Zexc = Staging(wL).S(i).Water.Zexc
+                        Stg.S(i).Water.Z = Staging(wL).S(i).Water.Zexc
+                        Stg.S(i).Water.Zexc = Staging(wL).S(i).Water.Zexc
                     Next
                     Me.Staging.Insert(wR, Stg)
             End Select
