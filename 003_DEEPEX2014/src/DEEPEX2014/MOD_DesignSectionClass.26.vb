@@ -83,7 +83,7 @@ Partial Module MOD_DesignSectionClass
                     ST.MoveDX(xDIFF)
                 Next
             Next
-            If GetNumberOfWalls() > 1 Then
+            If GetNumberOfWalls() > 0 Then
                 For WI = 1 To GetNumberOfWalls()
                     ' Walls after the first are not left at the shifted Y. Each is put back on the
                     ' new section line through wall 0, offset by its X distance times
