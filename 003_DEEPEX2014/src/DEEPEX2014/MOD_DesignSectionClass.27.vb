@@ -413,8 +413,8 @@ Partial Module MOD_DesignSectionClass
             Dim MytypeIndex = New List(Of Integer), MywallTypeClassIndex = New List(Of Integer), wallTypeClassDescribe = New List(Of String)
 
             For i = 0 To N
-                MytypeIndex.Add(P3.WallSections(Staging(0).MyWall.MyWallIndex).WallType) 'first wall section property used
-                MywallTypeClassIndex.Add(P3.WallSections(Staging(0).MyWall.MyWallIndex).WallTypeClassIndex)
+                MytypeIndex.Add(P3.WallSections(Staging(i).MyWall.MyWallIndex).WallType) 'wall section property of each wall used
+                MywallTypeClassIndex.Add(P3.WallSections(Staging(i).MyWall.MyWallIndex).WallTypeClassIndex)
                 wallTypeClassDescribe.Add(WallTypeClasses(MywallTypeClassIndex(i)).Describe)
             Next
 
