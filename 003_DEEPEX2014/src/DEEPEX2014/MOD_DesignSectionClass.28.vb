@@ -116,7 +116,7 @@ Partial Module MOD_DesignSectionClass
                 Return t
             End If
             Dim s As String = ""
-            If Supports.Count > 0 Then s = "s"
+            If Supports.Count > 1 Then s = "s"
             For Each ss In Me.Supports
                 Dim d As String = "Bracing method: " & ss.GetDescription(False) & s
                 ' Repeated descriptions are skipped, so each one appears once, in first-seen
