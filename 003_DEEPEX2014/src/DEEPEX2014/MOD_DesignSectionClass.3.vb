@@ -362,7 +362,6 @@ Partial Module MOD_DesignSectionClass
                     numStages = SurfaceSettings.GetUpperBound(0)
                     ReDim DS2.SurfaceSettings(numStages)
                     For i = 0 To numStages
-                        If DS2.SurfaceSettings(i).MyPen Is Nothing Then DS2.SurfaceSettings(i).MyPen = New Pen(Color.Black)
                         DS2.SurfaceSettings(i) = SurfaceSettings(i)
                     Next
                 Catch ex As Exception
@@ -373,7 +372,6 @@ Partial Module MOD_DesignSectionClass
                     numStages = LayerLineSettings.GetUpperBound(0)
                     ReDim DS2.LayerLineSettings(numStages)
                     For i = 0 To numStages
-                        DS2.LayerLineSettings(i).MyPen = New Pen(Color.LightGray)
                         DS2.LayerLineSettings(i) = LayerLineSettings(i)
                     Next
                 Catch ex As Exception
@@ -385,7 +383,6 @@ Partial Module MOD_DesignSectionClass
                     numStages = WaterSettings.GetUpperBound(0)
                     ReDim DS2.WaterSettings(numStages)
                     For i = 0 To numStages
-                        DS2.WaterSettings(i).MyPen = New Pen(Color.Blue)
                         DS2.WaterSettings(i) = WaterSettings(i)
                     Next
                 Catch ex As Exception
@@ -615,7 +612,8 @@ Partial Module MOD_DesignSectionClass
                     If MAT_Changes.Count > 0 Then
                         N = MAT_Changes.Count - 1
                         For i = 0 To N
-                            DS2.MAT_Changes(i) = MAT_Changes(i)
+                            DS2.MAT_Changes.Add(New MaterialChange(CStr(0), 0, 0, 0, 0))
+                            MAT_Changes(i).CopyTo(DS2.MAT_Changes(i))
                         Next
                     End If
 
