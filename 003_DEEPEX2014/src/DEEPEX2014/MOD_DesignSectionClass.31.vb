@@ -139,7 +139,7 @@ Partial Module MOD_DesignSectionClass
                     For stageIndex = 0 To DS1.GetNumberOfStages
                         Dim myIndex = DS1.Staging(c).S(stageIndex).SurfaceR.GetUpperBound(0)
                         Dim SR As Double = (DS1.Staging(c).S(stageIndex).SurfaceR(myIndex).Y - DS1.Staging(c).S(stageIndex).SurfaceR(myIndex - 1).Y) / (DS1.Staging(0).S(stageIndex).SurfaceR(myIndex).X - DS1.Staging(0).S(stageIndex).SurfaceR(myIndex - 1).X)
-                        Dim myY As Double = DS1.Staging(c).S(stageIndex).SurfaceR(0).Y + SR * (xRIGHT - DS1.Staging(0).S(stageIndex).SurfaceR(myIndex).X)
+                        Dim myY As Double = DS1.Staging(c).S(stageIndex).SurfaceR(myIndex).Y + SR * (xRIGHT - DS1.Staging(0).S(stageIndex).SurfaceR(myIndex).X)
                         DS1.Staging(c).S(stageIndex).SurfaceR(myIndex) = New Dpoint With {.X = xRIGHT, .Y = myY}
                     Next
                 Else
@@ -165,7 +165,8 @@ Partial Module MOD_DesignSectionClass
                 DS1.Staging(i).MyWall.X = myXs(j + 1)
                 DS1.Staging(i).MyWall.MyWallIndex = 0
                 'wall
-                DS1.Staging(i).MyWall.Y = DS1.Staging(i).MyWall.L = 0.5
+                DS1.Staging(i).MyWall.L = 0.5
+                DS1.Staging(i).MyWall.Y = DS1.Staging(i).MyWall.L
 
                 'surface not uniform
                 If embT.SubGradeElevationMode = SubGradeElevationTypes.UniformSubGradetoWallBase Then
@@ -415,7 +416,7 @@ Partial Module MOD_DesignSectionClass
 
                                     DS1.Staging(0).MyWall.UseRT_Wall = True
                                     DS1.Staging(0).MyWall.Top = embT.WallTopEL
-                                    DS1.Staging(0).MyWall.L = RT_wload.H '--v14   top-base
+                                    DS1.Staging(0).MyWall.L = DS1.Staging(0).RT_Wal.H '--v14   top-base
                                     DS1.Staging(0).MyWall.MyRT_WallIndex = D
                                     Set_RT_WallPath(DS1.Staging(0).RT_Wal, DS1.Staging(0).MyWall, DS1.ProjectInfo, P3)
                                 End If
@@ -439,7 +440,7 @@ Partial Module MOD_DesignSectionClass
                                     DS1.Staging(0).S(stageIndex).Water.Type = 2
                                     DS1.Staging(0).S(stageIndex).Water.Mode = 3
                                     If ELwaterLeft > ELwaterRight Then
-                                        DS1.Staging(0).S(stageIndex).Water.Zexc = Math.Max(DS1.Staging(0).S(stageIndex).Water.Zexc, ptsWLTemplateResults(3).Y)
+                                        If ptsWLTemplateResults.Count > 3 Then DS1.Staging(0).S(stageIndex).Water.Zexc = Math.Max(DS1.Staging(0).S(stageIndex).Water.Zexc, ptsWLTemplateResults(3).Y)
                                     Else
                                         DS1.Staging(0).S(stageIndex).Water.Z = Math.Max(DS1.Staging(0).S(stageIndex).Water.Z, ptsWLTemplateResults(0).Y)
                                     End If
@@ -451,7 +452,7 @@ Partial Module MOD_DesignSectionClass
                                     ' runs level from the left limit to the slope, then to the
                                     ' right side.
                                     If ELwaterLeft > ELwaterRight Then
-                                        If ELwaterLeft <= ptsWLTemplateResults(1).Y And ELwaterLeft >= ptsWLTemplateResults(0).Y Then
+                                        If ptsWLTemplateResults.Count > 3 AndAlso (ELwaterLeft <= ptsWLTemplateResults(1).Y And ELwaterLeft >= ptsWLTemplateResults(0).Y) Then
                                             Dim surf As New SurfaceLine
                                             ReDim surf.PT(3)
                                             surf.PT(0).X = DS1.Staging(0).S(stageIndex).SurfaceL(0).X
@@ -480,7 +481,7 @@ Partial Module MOD_DesignSectionClass
                                         End If
                                     Else 'elerightgreater than eleleft
                                         'check botoom of left slope
-                                        If ELwaterRight <= ptsWLTemplateResults(2).Y And ELwaterLeft >= ptsWLTemplateResults(3).Y Then
+                                        If ptsWLTemplateResults.Count > 3 AndAlso (ELwaterRight <= ptsWLTemplateResults(2).Y And ELwaterLeft >= ptsWLTemplateResults(3).Y) Then
                                             Dim surf As New SurfaceLine
                                             ReDim surf.PT(3)
                                             surf.PT(0).X = DS1.Staging(0).S(stageIndex).SurfaceL(0).X
