@@ -483,8 +483,8 @@ Partial Module MOD_DesignSectionClass
         ''' Appends left toe-berm points, built seaward (decreasing X) from the ground point of the
         ''' main slope, and returns their labels in ascending X order. For example, base (0,-10),
         ''' core height 2, berm height 3, gradient 0.5, width 4, toe slope 1.5 and extension 6 give:
-        ''' berm start (10,-5), top points at X 9.7 and 5.7, berm end (1.2,-7) and core end
-        ''' (-4.8,-7).
+        ''' berm start (10,-5), top points at X 9.7 and 5.7, berm end (1.2,-8) and core end
+        ''' (-4.8,-8).
         ''' </summary>
         Private Function AddToeBermGeometry(ByRef PTS As List(Of Dpoint), ByRef seaSideBasePoint As Dpoint, ByRef T As EmbankmentTemplate, ByRef xg() As Double, ByRef yg() As Double, ByRef mainSlope As Double) As List(Of String)
             Dim LISTPOSTOE As New List(Of String)
@@ -514,19 +514,19 @@ Partial Module MOD_DesignSectionClass
 
             Dim PT_BERM_END As New Dpoint
             PT_BERM_END.X = PT_BERM_START_TOP_RIGHT.X - T.TOE_BERM_HEIGHT * T.TOE_BERM_SLOPE
-            PT_BERM_END.Y = elTOE - T.TOE_CORE_HEIGHT
+            PT_BERM_END.Y = elTOE - T.TOE_BERM_HEIGHT
 
             Dim PT_CORE_END As New Dpoint
             PT_CORE_END.X = PT_BERM_END.X - T.TOE_CORE_EXTENSION
-            PT_CORE_END.Y = elTOE - T.TOE_CORE_HEIGHT
+            PT_CORE_END.Y = elTOE - T.TOE_BERM_HEIGHT
 
             Dim pt_Core_Start As New Dpoint
             Dim ii As Integer
             Dim jj As Integer
 
             ' The core start is where a line with the main gradient from the core end meets the
-            ' ground. If it misses, only four points and four labels are added, and the core start
-            ' and berm end are omitted.
+            ' ground. If it misses, only five points and five labels are added, and the core start
+            ' is omitted.
             If Find_Line_SurfaceIntersectionFromPoint(PT_CORE_END.X, PT_CORE_END.Y, mainSlope, pt_Core_Start.X, pt_Core_Start.Y, xg, yg, False, ii, jj) Then
                 CORETOEBERMPOINTS.Add(pt_Core_Start)
                 CORETOEBERMPOINTS.Add(PT_CORE_END)
@@ -544,6 +544,8 @@ Partial Module MOD_DesignSectionClass
                 LISTPOSTOE.Add("SURFACE_PT")
             Else
                 CORETOEBERMPOINTS.Add(PT_CORE_END)
+                LISTPOSTOE.Add("CORE_TOP_LEFT")
+                CORETOEBERMPOINTS.Add(PT_BERM_END)
                 LISTPOSTOE.Add("TOE_BERM_START")
                 CORETOEBERMPOINTS.Add(PT_BERM_START_TOP_RIGHT)
                 LISTPOSTOE.Add("TOE_BERM_TOP_LEFT")
@@ -619,7 +621,7 @@ Partial Module MOD_DesignSectionClass
 
                 Dim PT_BERM_END As New Dpoint()
                 PT_BERM_END.X = PT_BERM_START_TOP_RIGHT.X + T.TOE_BERM_HEIGHT * T.TOE_BERM_SLOPE
-                PT_BERM_END.Y = elTOE - T.TOE_CORE_HEIGHT
+                PT_BERM_END.Y = elTOE - T.TOE_BERM_HEIGHT
                 CORETOEBERMPOINTS.Add(PT_BERM_START)
                 LISTPOSTOE.Add("SURFACE_PT")
                 CORETOEBERMPOINTS.Add(PT_BERM_START_TOP_LEFT)
@@ -632,7 +634,7 @@ Partial Module MOD_DesignSectionClass
                 If T.SPECIFY_CORE_EXTENSION_RIGHT Then
                     Dim coreEndPoint As New Dpoint()
                     coreEndPoint.X = PT_BERM_END.X + T.TOE_CORE_EXTENSION_RIGHT
-                    coreEndPoint.Y = elTOE - T.TOE_CORE_HEIGHT
+                    coreEndPoint.Y = elTOE - T.TOE_BERM_HEIGHT
                     Dim coreStartPoint As New Dpoint()
                     Dim ii As Integer
                     Dim jj As Integer
