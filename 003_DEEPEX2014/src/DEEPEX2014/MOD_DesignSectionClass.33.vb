@@ -41,7 +41,7 @@ Partial Module MOD_DesignSectionClass
             Dim offsetPath_surfaceL As New List(Of Dpoint)
             Dim offsetPath_surfaceR As New List(Of Dpoint)
 
-            For i = iTOEBERM_top_right To iSURL
+            For i = Math.Max(iTOEBERM_top_right, 0) To iSURL
                 offsetPath_surfaceL.Add(New Dpoint With {
                                         .X = surfacePTS(i).X,
                                         .Y = surfacePTS(i).Y
@@ -240,7 +240,7 @@ Partial Module MOD_DesignSectionClass
                                 ' The right path's first point can coincide with the inner face's
                                 ' last point. It is dropped so the joined outline has no repeated
                                 ' vertex.
-                                If PointsMatch(offsetPath_surfaceR(0),
+                                If armor_right IsNot Nothing AndAlso PointsMatch(offsetPath_surfaceR(0),
                                                    armor_right(armor_right.Count - 1), 5) Then
                                     offsetPath_surfaceR.RemoveAt(0)
                                 End If
@@ -517,7 +517,7 @@ Partial Module MOD_DesignSectionClass
                                   .Y = layer.LimitELright
                                   })
 
-                                armor_L = AdjustPointPathForCutLine(armor_L, baseline_surfacePTS, False)
+                                armor_L = AdjustPointPathForCutLine(armor_L, cutZoneRL, False)
                             End If
 
 
