@@ -579,21 +579,21 @@ Partial Module MOD_DesignSectionClass
                     ' surface falling from left to right, make sure points are on surface as well....
                     For jW = 0 To Me.GetNumberOfWalls()
                         With Me.Staging(jW).S(MyN)
-                            For i = 0 To .SurfaceR.GetUpperBound(0)
+                            For i = 0 To .SurfaceL.GetUpperBound(0)
                                 ' Mirror of the rising case: after each append PT(n) moves to the
                                 ' new point, so the next one must lie right of it. Walking from
                                 ' index 0 up appends points in rising X toward PT(0).
-                                If .SurfaceR(i).X < s.PT(0).X And .SurfaceR(i).X > s.PT(n).X Then
-                                    If PointsMatch(.SurfaceR(i), s.PT(n), iROUND) = False Then
-                                        s.PT.Add(New Dpoint With {.X = Me.Staging(jW).S(MyN).SurfaceR(i).X, .Y = Me.Staging(jW).S(MyN).SurfaceR(i).Y})
+                                If .SurfaceL(i).X < s.PT(0).X And .SurfaceL(i).X > s.PT(n).X Then
+                                    If PointsMatch(.SurfaceL(i), s.PT(n), iROUND) = False Then
+                                        s.PT.Add(New Dpoint With {.X = Me.Staging(jW).S(MyN).SurfaceL(i).X, .Y = Me.Staging(jW).S(MyN).SurfaceL(i).Y})
                                         n = s.PT.Count - 1
                                     End If
                                 End If
                             Next
-                            For i = 0 To .SurfaceL.GetUpperBound(0)
-                                If .SurfaceL(i).X < s.PT(0).X And .SurfaceL(i).X > s.PT(n).X Then
-                                    If PointsMatch(.SurfaceL(i), s.PT(n), iROUND) = False Then
-                                        s.PT.Add(New Dpoint With {.X = Me.Staging(jW).S(MyN).SurfaceL(i).X, .Y = Me.Staging(jW).S(MyN).SurfaceL(i).Y})
+                            For i = 0 To .SurfaceR.GetUpperBound(0)
+                                If .SurfaceR(i).X < s.PT(0).X And .SurfaceR(i).X > s.PT(n).X Then
+                                    If PointsMatch(.SurfaceR(i), s.PT(n), iROUND) = False Then
+                                        s.PT.Add(New Dpoint With {.X = Me.Staging(jW).S(MyN).SurfaceR(i).X, .Y = Me.Staging(jW).S(MyN).SurfaceR(i).Y})
                                         n = s.PT.Count - 1
                                     End If
                                 End If
