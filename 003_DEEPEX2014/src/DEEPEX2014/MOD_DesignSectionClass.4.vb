@@ -669,7 +669,7 @@ Partial Module MOD_DesignSectionClass
                 ST.SurfaceL(2).X = X0
                 ST.SurfaceL(1).X = ST.SurfaceL(2).X - DX
                 ST.SurfaceL(1).Y = EL2
-                ST.SurfaceL(2).Y = EL2
+                ST.SurfaceL(0).Y = EL2
             Else
 
                 ' The old outer X is read before the resize, so the right end keeps its position.
