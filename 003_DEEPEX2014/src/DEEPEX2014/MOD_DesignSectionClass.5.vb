@@ -217,7 +217,7 @@ Namespace DEEPEX2014
                         ReturnActiveWallBottom = Math.Min(tempBottom, ReturnActiveWallBottom)
                     End If
                 Next
-                If Not tempBoolean Then
+                If ReturnActiveWallBottom = 1000000000 Then
                     ReturnActiveWallBottom = Staging(Windex).MyWall.Top - Staging(Windex).MyWall.L
                 End If
 
