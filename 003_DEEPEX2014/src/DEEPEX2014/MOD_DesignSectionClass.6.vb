@@ -560,14 +560,14 @@ jump25:
                             CheckStrut = False
                             If P3.Soils(I).FRcv = 0 Then
                                 P3.Soils(I).FRcv = 28
-                                tempECHO = tempECHO & "Clay soil: " & P3.Soils(I).Name & " FRcv was zero set new value FRcv = 28 deg (please change this value)"
+                                tempECHO = tempECHO & "Clay soil: " & P3.Soils(I).Name & " FRcv was zero set new value FRcv = 28 deg (please change this value)" & vbNewLine
                                 ATemp = True
                             End If
                             ' The replacement peak angle is atan(tan(FRcv)/1.5). For example, FRcv
                             ' = 28 deg gives tan = 0.5317, divided by 1.5 = 0.3545, giving about
                             ' 19.52 deg.
                             If P3.Soils(I).FRpeak >= P3.Soils(I).FRcv Then
-                                Answer = "Clay soil: " & P3.Soils(I).Name & " FRpeak >= FRconstant.volume Change FRpeak to atan(tan(FrCV)/1.5) = " & Math.Round(P3.Soils(I).FRpeak, 3) & " deg?"
+                                Answer = "Clay soil: " & P3.Soils(I).Name & " FRpeak >= FRconstant.volume Change FRpeak to atan(tan(FrCV)/1.5) = " & Math.Round(Math.Atan(Math.Tan(P3.Soils(I).FRcv * Math.PI / 180) / 1.5) * 180 / Math.PI, 3) & " deg?"
                                 If MsgBox(Answer, vbYesNo, "Integrity check: Clay model issue non-linear analysis.") = MsgBoxResult.Yes Then
                                     P3.Soils(I).FRpeak = Math.Round(Math.Atan(Math.Tan(P3.Soils(I).FRcv * Math.PI / 180) / 1.5) * 180 / Math.PI, 3)
                                     tempECHO = tempECHO & "Clay soil: " & P3.Soils(I).Name & " FRpeak >= FRconstant.volume Change FRpeak to atan(tan(FrCV)/1.5) = " & Math.Round(P3.Soils(I).FRpeak, 3) & " deg" & vbNewLine
@@ -575,7 +575,7 @@ jump25:
                                 End If
                             End If
                             If P3.Soils(I).FR = 0 Then
-                                tempECHO = tempECHO & "Clay soil: " & P3.Soils(I).Name & " FR.effective = 0 (please change this value)"
+                                tempECHO = tempECHO & "Clay soil: " & P3.Soils(I).Name & " FR.effective = 0 (please change this value)" & vbNewLine
                             End If
                             ' The peak Ka and Kp tests run only when the peak angle was not
                             ' already changed. Otherwise they are recalculated anyway.
@@ -709,7 +709,7 @@ jump25:
                             End If
                         Else
                             If P3.Soils(I).FR = 0 And P3.Soils(I).c = 0 Then
-                                tempECHO = tempECHO & "Soil: " & P3.Soils(I).Name & " FR.effective = 0 and c'= 0 (please change this value)"
+                                tempECHO = tempECHO & "Soil: " & P3.Soils(I).Name & " FR.effective = 0 and c'= 0 (please change this value)" & vbNewLine
 
                             End If
 
