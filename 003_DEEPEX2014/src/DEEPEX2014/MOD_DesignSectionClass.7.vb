@@ -320,7 +320,7 @@ NXTE2:
             XSL = Staging(0).S(0).SurfaceR(0).X
             If UseRightWall = True Then
                 XwallR = Staging(1).MyWall.X
-                XSR = Staging(1).S(1).SurfaceR(0).X
+                XSR = Staging(1).S(0).SurfaceR(0).X
             End If
             For i = 0 To Surcharges.Count - 1
                 If Surcharges(i).IsSurface = True Then
@@ -336,7 +336,7 @@ NXTE2:
                                 tempECHO = tempECHO & "*Surface surcharge " & i & " on right side had zero width. Issue fixed right point moved by +1, please verify." & vbCrLf
                                 Surcharges(i).X2 = Surcharges(i).X1 + 1
                             Else
-                                If Math.Round(Surcharges(i).X1, 4) >= Math.Round(XSR) Then
+                                If Math.Round(Surcharges(i).X1, 4) >= Math.Round(XSR, 4) Then
                                     tempECHO = tempECHO & "*Surface surcharge " & i & " on right side of 2nd wall had zero width. Issue fixed right point moved by +1, please verify." & vbCrLf
                                     Surcharges(i).X2 = Surcharges(i).X1 + 1
                                 Else
