@@ -74,14 +74,14 @@ Partial Module MOD_DesignSectionClass
 
                     If SP.Item(i).IsPile = True Then
                         'Find the maximum beam load.
-                        C = Math.Abs(SP.Item(i).Flat(0))
+                        C = Math.Abs(SP.Item(i).Flat(0) / SF)
                         For j = 0 To NStage
                             C = Math.Max(C, Math.Abs(SP.Item(i).Flat(j) / SF))
                         Next j
                         C = Math.Round(C, 3)
                         TableS(SurchargeMethod_Wedge_Difference, 1 + 1 + i) = CStr(C)
 
-                        C = Math.Abs(SP.Item(i).M(0))
+                        C = Math.Abs(SP.Item(i).M(0) / SF)
                         For j = 0 To NStage
                             C = Math.Max(C, Math.Abs(SP.Item(i).M(j) / SF))
                         Next j
@@ -383,6 +383,7 @@ Partial Module MOD_DesignSectionClass
             End Select
 
             For iWall As Integer = 0 To GetNumberOfWalls()
+                A = 0
 
                 For i = 0 To GetNumberOfStages()
                     Ni = Staging(iWall).S.Item(i).SurfaceL.GetUpperBound(0)
@@ -556,7 +557,7 @@ Partial Module MOD_DesignSectionClass
                 ' The right wall is tracked separately in A1, B1, WSur1 and SIndx1, so each wall
                 ' gets its own deepest stage.
                 If UseRightWall = True Then
-                    Ni = Staging(0).S.Item(i).SurfaceR.GetUpperBound(0)
+                    Ni = Staging(1).S.Item(i).SurfaceL.GetUpperBound(0)
                     SpaceF = Math.Max(Staging(1).S.Item(i).SurfaceL(Ni).Y, Staging(1).S.Item(i).SurfaceR(0).Y)
                     SoilF = Math.Min(Staging(1).S.Item(i).SurfaceL(Ni).Y, Staging(1).S.Item(i).SurfaceR(0).Y)
                     CurrZ = SpaceF - SoilF
@@ -574,7 +575,7 @@ Partial Module MOD_DesignSectionClass
             S2 = SoilAt_XYZ(SIndx, Staging(0).MyWall.X, Zsoil, Staging(0).S(SIndx), MyB, Staging(0).MyWall, SL, Ski, False, Me, UseCustomLineMode, False, False, P3.Slabs, P3, 0)
             Theta1 = S2.FR * Math.PI / 180
             If UseRightWall = True Then
-                S2 = SoilAt_XYZ(SIndx1, Staging(1).MyWall.X, Zsoil, Staging(1).S(SIndx), MyB, Staging(1).MyWall, SL, Ski, False, Me, UseCustomLineMode, False, False, P3.Slabs, P3, 0)
+                S2 = SoilAt_XYZ(SIndx1, Staging(1).MyWall.X, Zsoil, Staging(1).S(SIndx1), MyB, Staging(1).MyWall, SL, Ski, False, Me, UseCustomLineMode, False, False, P3.Slabs, P3, 0)
                 Theta2 = S2.FR * Math.PI / 180
             End If
 
