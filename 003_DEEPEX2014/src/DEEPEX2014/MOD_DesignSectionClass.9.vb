@@ -614,12 +614,13 @@ Partial Module MOD_DesignSectionClass
 
                 L = Me.PorePressureLines.Count - 1
 
-                Dim PenL As New System.Drawing.Pen(Color.Blue)
+                Using PenL As New System.Drawing.Pen(Color.Blue)
                 PenL.DashStyle = DashStyle.Dash
                 For IL = 0 To L
                     Me.PorePressureLines(IL).Draw(g, Xo, Yo, MyG, PenL)
 
                 Next
+                End Using
             Catch ex As Exception
 
             End Try
