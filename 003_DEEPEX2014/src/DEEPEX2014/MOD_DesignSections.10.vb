@@ -342,6 +342,10 @@ Partial Module MOD_DesignSections
                 Next
             End If
         End If
+        Pen1.Dispose()
+        TextB.Dispose()
+        KpTimesB.Dispose()
+        Rough1TimesB.Dispose()
     End Sub
 #End Region
 
