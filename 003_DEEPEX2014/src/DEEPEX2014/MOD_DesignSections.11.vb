@@ -138,6 +138,8 @@ Partial Module MOD_DesignSections
                 dFR = 1
                 fSTAB = 1
                 FsPercent = ""
+                tempRatEnd = 1
+                DivideRatEnd = False
 
                 ' A single active code takes its factors from the stage's code index and case.
                 If SL(indx).UseInVariation And STcode.SoilCode_Use And Not STcode.UseMultipleCodes Then
@@ -278,7 +280,7 @@ Partial Module MOD_DesignSections
                             If Y.S(0).UseGlobalMultiplierInParatie Then
                                 tempKALs(itop) = FsPercent & "(" & Math.Round(tempKaBL(itop), 3) & ")x" & Math.Round(Y.S(0).F_DriveEarth, 3)
                             Else
-                                tempKALs(itop) = Math.Round(tempKaBL(itop), 3)
+                                tempKALs(itop) = FsPercent & Math.Round(tempKaBL(itop), 3)
                             End If
                             tempKPLs(itop) = FsPercent & Math.Round(tempKpBL(itop), 3)
                             tempKARs(itop) = FsPercent & Math.Round(tempKaBR(itop), 3)
@@ -290,7 +292,7 @@ Partial Module MOD_DesignSections
                             Else
                                 tempKARs(itop) = FsPercent & "(" & Math.Round(tempKaBL(itop), 3) & ")x" & Math.Round(Y.S(0).F_DriveEarth, 3)
                             End If
-                            tempKARs(itop) = FsPercent & Math.Round(tempKaBL(itop), 3)
+                            If Not Y.S(0).UseGlobalMultiplierInParatie Then tempKARs(itop) = FsPercent & Math.Round(tempKaBL(itop), 3)
                             tempKPLs(itop) = FsPercent & Math.Round(tempKpBR(itop), 3)
                             If DivideRatEnd Then tempKPLs(itop) = tempKPLs(itop) & "/" & Math.Round(fixedRESv, 3)
                             tempKALs(itop) = FsPercent & Math.Round(tempKaBR(itop), 3)
@@ -366,6 +368,7 @@ Partial Module MOD_DesignSections
                             FsPercent = "Hoek-Brown"
                             If DoActive Then FR_String_AA = ""
                             DoActive = False
+                            DoPassive = False
                         End If
                     End If
 
@@ -381,7 +384,7 @@ Partial Module MOD_DesignSections
                         End If
                     End If
                     If Not DoPassive Then
-                        tempKARs(itop) = FR_String_AA
+                        tempKARs(itop) = FsPercent & FR_String_AA
                     Else
                         If tempRatEnd = 1 Then
                             tempKARs(itop) = FsPercent & Math.Round(Ka_2ndlayer, 3)
