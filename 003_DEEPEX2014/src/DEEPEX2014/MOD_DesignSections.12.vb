@@ -91,7 +91,7 @@ Partial Module MOD_DesignSections
             KpLval = KpLeft
             KpOKL = True
         Else
-            KpOKR = False
+            KpOKL = False
         End If
 
         If GetInR Then 'AlfaR can be calculated
@@ -106,7 +106,7 @@ Partial Module MOD_DesignSections
         If UseSprings Then
             Dim KpF As Double = KpSprings
             Dim ctemp As Boolean = True
-            Dim Kp_Rankine As Double = Rankine_Kp(temp_Fr_base, ctemp)
+            Dim Kp_Rankine As Double = Rankine_Kp(MyFRbase, ctemp)
 
             ' With springs, the spring coefficient is scaled by how far the computed Kp differs
             ' from Rankine. Example: KpF = 3, KpRight = 4, Kp_Rankine = 3 gives 4. A side without
@@ -232,9 +232,9 @@ Partial Module MOD_DesignSections
             If ST.WedgeSettings.UseDistributionAngleActive = True And UseSprings = False Then
                 KaL = Coulomb_Ka(Temp_Frad, KAAngeC, 0, Temp_Deltaradin, True, GetToHorizontalB)
                 KaLval = KaL
-                KaOKR = False
+                KaOKL = False
             Else
-                KaOKR = False
+                KaOKL = False
 
             End If
         End If
