@@ -866,7 +866,7 @@ Partial Module MOD_DesignSections
                         Val = DS(J).Staging(0).Wres.RES.HoopMinAll
 
                         If OptionIncludeWallElementsB Then WallElement_ReturnCriticalValues(Value, Val, 62, 0, DS(J).WallElements, 0, True, True, False, False, True, P3)
-                        S(II, J) = Math.Round(DS(J).Staging(0).Wres.RES.HoopMinAll, P3.GeneralInfo.RoundF)
+                        S(II, J) = Math.Round(Val, P3.GeneralInfo.RoundF)
 
                         II = II + 1
                         S(II, J) = Math.Round(DS(J).Staging(0).Wres.RES.HoopMinSigmaAll, P3.GeneralInfo.RoundF + 2)
