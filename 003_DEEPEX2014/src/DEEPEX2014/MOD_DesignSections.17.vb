@@ -206,6 +206,7 @@ Partial Module MOD_DesignSections
                     rowIndex += 1
                     Value = 0
                     Comment = CStr(DS.Staging(0).MyWall.S)
+                    SigmaMax = DS.Staging(0).MyWall.S
                     If DS.Staging(0).MyWall.UseRT_Wall Then SigmaMax = 1
                     Vmax = Max(Abs(DS.Staging(0).Wres.RES.VmaxST(i)), Abs(DS.Staging(0).Wres.RES.VminST(i))) / SigmaMax
 
