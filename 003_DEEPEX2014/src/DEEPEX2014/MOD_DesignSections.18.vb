@@ -565,7 +565,7 @@ Partial Module MOD_DesignSections
                             If DS.Staging(0).S(j).SpringIsCalculated Then
                                 If DS.Staging(0).S(j).Use_Zcut Then
                                     p2 = Math.Max(p2, DS.Staging(0).S(j).Zcut)
-
+                                    Bu = True
                                 End If
 
                             End If
@@ -657,7 +657,7 @@ Partial Module MOD_DesignSections
                     S(i, j) = "N/A"
                     If DS.Staging(iW).S(j).FShydIsCalculated Then
                         If Not Double.IsNaN(DS.Staging(iW).S(j).FShyd) Then
-                            p9 = Math.Min(p9, DS.Staging(0).S(j).FShyd)
+                            p9 = Math.Min(p9, DS.Staging(iW).S(j).FShyd)
                         End If
                     End If
 
