@@ -437,6 +437,7 @@ Partial Module MOD_DesignSections
                 If DS(iD).Staging(0).S(0).UseMultipleCodes Then
                     codeIndex = -2
                     codeIndexN = -2
+                    caseIndex = -2
                     iRw += 1
                     ' S is indexed (column, row) because ReDim Preserve can only resize the last
                     ' dimension. Rows grow one at a time together with the four index arrays.
@@ -529,6 +530,8 @@ Partial Module MOD_DesignSections
                                 codeIndex = DS(iD).Staging(0).S([iS]).SoilCode_Index
                                 caseIndex = DS(iD).Staging(0).S([iS]).SoilCode_Case
                             End If
+                            RowCodeIndex(iRw) = codeIndex
+                            RowCaseIndex(iRw) = caseIndex
                             If codeIndex >= 0 Then
                                 S(2, iRw) = SoilCodes(codeIndex).Name
                                 S(3, iRw) = SoilCodes(codeIndex).S(caseIndex).Name
@@ -554,8 +557,8 @@ Partial Module MOD_DesignSections
     Public Sub GenerateSteelCodeTableAllDesignSections(ByRef DS() As MOD_DesignSectionClass.DesignSection, ByRef S(,) As String, ByRef IncludeIntegerDS As Boolean, ByRef RowCodeIndex() As Integer, ByRef RowCaseIndex() As Integer, ByRef RowDSindex() As Integer, ByRef RowStageIndex() As Integer)
         Dim iD, iSt, iRw As Integer
         Dim validS As Boolean = True
-        Dim codeIndex, FS As Integer
-        Dim codeIndexN, FSN As Integer
+        Dim codeIndex As Integer, FS As Double
+        Dim codeIndexN As Integer, FSN As Double
         Dim SteeeDefined As Boolean
         Dim steelDefinedN As Boolean
         Dim codeIndexChanged As Boolean = False
@@ -571,14 +574,14 @@ Partial Module MOD_DesignSections
                 FS = 1
                 iSt = 0
                 SteeeDefined = DS(iD).Staging(0).S(iSt).UseWallFS
-                ' CInt rounds to the nearest integer, half to even. Factors 1.2 and 1.4 both
-                ' compare as 1 and do not split the section into stages, while 1.5 becomes 2.
-                FS = CInt(DS(iD).Staging(0).S(iSt).FS_STR_Wall)
+                ' The factor is compared as read, so factors such as 1.2 and 1.4 split the
+                ' section into stages.
+                FS = DS(iD).Staging(0).S(iSt).FS_STR_Wall
                 codeIndexChanged = False
 
                 For iSt = 0 To DS(iD).GetNumberOfStages
                     steelDefinedN = DS(iD).Staging(0).S(iSt).UseWallFS
-                    FSN = CInt(DS(iD).Staging(0).S(iSt).FS_STR_Wall)
+                    FSN = DS(iD).Staging(0).S(iSt).FS_STR_Wall
                     If steelDefinedN <> SteeeDefined Then
                         codeIndexChanged = True
                         Exit For
@@ -603,12 +606,12 @@ Partial Module MOD_DesignSections
                     If IncludeIntegerDS Then NmS = CStr(iD) & ": " & NmS
                     S(0, iRw) = NmS
                     S(1, iRw) = "All Stages"
-                    If CInt(SteeeDefined) >= 0 Then
-                        S(2, iRw) = SoilCodes(CInt(SteeeDefined)).Name
+                    If SteeeDefined Then
+                        S(2, iRw) = "Wall FS Used"
                     Else
-                        S(2, iRw) = "Service Design"
-                        S(3, iRw) = "Service"
+                        S(2, iRw) = "Wall FS Not Used"
                     End If
+                    S(3, iRw) = CStr(FS)
                 Else
                     For iSt = 0 To DS(iD).GetNumberOfStages
                         iRw += 1
@@ -623,16 +626,14 @@ Partial Module MOD_DesignSections
                         If IncludeIntegerDS Then NmS = CStr(iD) & ": " & NmS
                         S(0, iRw) = NmS
                         S(1, iRw) = CStr(iSt) & ": " & DS(iD).Staging(0).S(iSt).Name
-                        SteeeDefined = True
-                        If DS(iD).Staging(0).S(iSt).SoilCode_Use Then
-                            SteeeDefined = (DS(iD).Staging(0).S(iSt).SoilCode_Index <> 0)
-                        End If
-                        If CInt(SteeeDefined) >= 0 Then
-                            S(2, iRw) = SoilCodes(CInt(SteeeDefined)).Name
+                        SteeeDefined = DS(iD).Staging(0).S(iSt).UseWallFS
+                        FSN = DS(iD).Staging(0).S(iSt).FS_STR_Wall
+                        If SteeeDefined Then
+                            S(2, iRw) = "Wall FS Used"
                         Else
-                            S(2, iRw) = "Service Design"
-                            S(3, iRw) = "Service"
+                            S(2, iRw) = "Wall FS Not Used"
                         End If
+                        S(3, iRw) = CStr(FSN)
                     Next
 
                 End If
