@@ -601,10 +601,10 @@ Partial Module MOD_DesignSections
         End Try
 
         Try
-            ' This runs after the soil-code read. For version 7.1 exactly, the codes just read are
-            ' replaced by one default General_SoilCode, so every file up to 7.1 ends with a single
+            ' This runs after the soil-code read. For versions before 7.1, the reset codes are
+            ' replaced by one default General_SoilCode, so every file before 7.1 ends with a single
             ' entry.
-            If MyVER <= 7.1 Then
+            If MyVER < 7.1 Then
                 'CREATE THE FIRST SOIL CODE
                 UserSoilCodes.Clear()
                 UserSoilCodes.Add(New General_SoilCode)
