@@ -405,11 +405,11 @@ Partial Module MOD_DesignSections
             BarMaxValue = MaxTimes
             BarIncrement = 1
 
-            ' Standardising discards the counted total: the maximum becomes 100 and each step is
-            ' 0.01.
+            ' Standardising scales the counted total: the maximum becomes 100 and each step is
+            ' 100 divided by the counted total.
             If StandardizeTo100 Then
                 BarMaxValue = 100
-                BarIncrement = BarIncrement * 0.01
+                BarIncrement = 100 / Math.Max(MaxTimes, 1)
             End If
 
         Catch ex As Exception
