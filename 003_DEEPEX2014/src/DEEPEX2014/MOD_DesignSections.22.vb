@@ -225,7 +225,7 @@ Partial Module MOD_DesignSections
                             ToeFSpas_FR = DS.Staging(0).S(MyN).ToeFSmob_Fres
                         End If
                         Try
-                            WeakDsafety = ToeFSpas_FR / ToeFSpas_FD
+                            WeakDsafety = If(ToeFSpas_FD = 0.0, 0.0, ToeFSpas_FR / ToeFSpas_FD)
                         Catch ex As Exception
                             WeakDsafety = 0.0
                         End Try
@@ -279,13 +279,13 @@ Partial Module MOD_DesignSections
                             DS.Staging(1).S(MyN).Use_FS_PAS = True
                             Dim SingleRow() As Double = New Double(DS.Staging(0).Wres.RES.EL.GetUpperBound(0)) {}
                             SingleRow = New Double(DS.Staging(1).Wres.RES.EL.GetUpperBound(0)) {}
-                            Call Place_LineLoadQ(MyN, SingleRow, DS.Staging(1).Wres, DS.Staging(1).S(MyN), DS.Water(1, MyN), MyB, S1_Y_LO_L, 1, 1, DS, TempUserCode, SoilCase1, UseStandardFactorB, StandardFactor, EchoString, MySpaceS)
+                            Call Place_LineLoadQ(MyN, SingleRow, DS.Staging(1).Wres, DS.Staging(1).S(MyN), DS.Water(1, MyN), MyB, S2_Y_LO_L, 1, 1, DS, TempUserCode, SoilCase1, UseStandardFactorB, StandardFactor, EchoString, MySpaceS)
                             Array_TransferSingleRowToDoubleArray(SingleRow, DS.Staging(1).Wres.QL, MyN)
                             'tip theory no water removed from weak side
                             Dim BaseResistance As Double
-                            If DS.Staging(0).S(MyN).UseBaseResistanceInToeFS = True Then
+                            If DS.Staging(1).S(MyN).UseBaseResistanceInToeFS = True Then
                                 Dim Tool As New ToeBaseResistanceCalculator
-                                BaseResistance = Tool.BaseResistance(MyN, DS.Staging(1).S(MyN), DS.Staging(1).Wres, DS, MyB, 1, MySoils, TempUserCode, DS.Staging(0).S(MyN).MyXML, True, DS.Staging(1).MyWall, P3)
+                                BaseResistance = Tool.BaseResistance(MyN, DS.Staging(1).S(MyN), DS.Staging(1).Wres, DS, MyB, 1, MySoils, TempUserCode, DS.Staging(1).S(MyN).MyXML, True, DS.Staging(1).MyWall, P3)
                             End If
 
                             WeakDsafety = MOD_DeepCalculator.FS_Toe_MULTI_PAS_TOTAL(MyN, DS.Staging(1).Wres, DS.Staging(1).S(MyN), 1, numsupportsinteger(numsupports), SingleRow, S2_Y_LO_L, 0, DM_tip, TempUserCode.S(SoilCase1).F_WaterDR, TempUserCode.S(SoilCase1).F_WaterRES, UseNetWaterB, DS.Staging(1).S(MyN).ToeFSpas_Fdr, DS.Staging(1).S(MyN).ToeFSpas_Fres, EchoString, MySpaceS, OptRecordXML, DS.Staging(1).S(MyN).MyXML, PreviousStabilized, BaseResistance, DS.Staging(1).MyWall, DS.ProjectInfo)
@@ -297,11 +297,11 @@ Partial Module MOD_DesignSections
                             'mod_1.0.5 
                             ToeFSpas_FR = DS.Staging(1).S(MyN).ToeFSpas_Fres
                         Else
-                            ToeFSpas_FD = DS.Staging(0).S(MyN).FS_Active_Theory + DS.Staging(0).MyWall.S * DS.Supports(numsupportsinteger(0)).Fx(MyN) / DS.Supports(numsupportsinteger(0)).S
-                            ToeFSpas_FR = DS.Staging(0).S(MyN).ToeFSmob_Fres
+                            ToeFSpas_FD = DS.Staging(1).S(MyN).FS_Active_Theory + DS.Staging(1).MyWall.S * DS.Supports(numsupportsinteger(0)).Fx(MyN) / DS.Supports(numsupportsinteger(0)).S
+                            ToeFSpas_FR = DS.Staging(1).S(MyN).ToeFSmob_Fres
                         End If
                         Try
-                            WeakDsafety = ToeFSpas_FR / ToeFSpas_FD
+                            WeakDsafety = If(ToeFSpas_FD = 0.0, 0.0, ToeFSpas_FR / ToeFSpas_FD)
                         Catch ex As Exception
                             WeakDsafety = 0.0
                         End Try
