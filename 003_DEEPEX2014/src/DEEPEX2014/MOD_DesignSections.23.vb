@@ -148,7 +148,7 @@ Partial Module MOD_DesignSections
             End If
             If DS(critDirMin).Staging(critWidMin).MyWall.UseRT_Wall Then
                 If critDirMin <> critBenDir Then
-                    Call OptimizeReinforcementBasedOnPoint(DS(critDirMin).Staging(critWid).Wres, DS(critDirMin), DS(critDirMin).Staging(iW).RT_Wal, _
+                    Call OptimizeReinforcementBasedOnPoint(DS(critDirMin).Staging(critWidMin).Wres, DS(critDirMin), DS(critDirMin).Staging(iW).RT_Wal, _
                                                        Nothing, NodeMin(0), StageMin(0), _
                                                        NodeMax(0), _
                                                        StageMax(0), _
@@ -199,7 +199,7 @@ Partial Module MOD_DesignSections
                 CodeFS = 1
                 'determine the governing F.S.
                 If DS(critDirMin).Staging(0).S(StageMax(0)).UseWallFS Then
-                    CodeFS = DS(critBenDir).Staging(0).S(StageMax(0)).FS_STR_Wall
+                    CodeFS = DS(critDirMin).Staging(0).S(StageMax(0)).FS_STR_Wall
                 End If
                 Call DS(critDirMin).Return_TempUserCode(StageMax(0), BEAMCritStage, myUserCode3)
                 If myUserCode3.S(0).UseWallFS Then
@@ -413,7 +413,7 @@ Partial Module MOD_DesignSections
                         If DS(Meth).Staging(MyL).S(StageMax(0)).SheetPileCorrosionSettings.ExamineCorrosion Then
 
                             Dim MySpile As New SteelBeam
-                            pdsect = DS(Meth).Staging(MyL).S(StageMin(0)).SheetPileCorrosionSettings.AdjustSheetBeamProperties( _
+                            pdsect = DS(Meth).Staging(MyL).S(StageMax(0)).SheetPileCorrosionSettings.AdjustSheetBeamProperties( _
                                 MySpile, DS(Meth).Staging(MyL).Wres.RES.EL(NodeMax(0)), DS(Meth).Staging(MyL).S(StageMax(0)), _
                                 StageMax(0), _
                                 DS(Meth).GetWallSection(MyL, P3).Sheet, _
