@@ -201,9 +201,12 @@ L0:
             If DS(i).WallElements.Count = 0 Then Continue For
 
             For j = 0 To DS(i).WallElements.Count - 1
-                ' This test indexes WallProperty with mn, which still holds its value from the
-                ' wall loop above; at this point it is not a stage index.
-                If DS(i).WallElements(j).WallProperty(mn) = X Then
+                ' The element is taken once if its wall property matches X at any stage.
+                Dim IsMatch As Boolean = False
+                For mn = 0 To DS(i).GetNumberOfStages
+                    If DS(i).WallElements(j).WallProperty(mn) = X Then IsMatch = True
+                Next
+                If IsMatch Then
                     k = k + 1
                     ReDim Preserve Item_Index(k)
                     ReDim Preserve Item_DS(k)
