@@ -205,7 +205,7 @@ Namespace DEEPEX2014
                     LoadsInParts(ix).Vy = 0
                     NewSafetyFactor = 1
                     If DS.Staging(0).S(StageNeg(0)).UseWallFS Then NewSafetyFactor = DS.Staging(0).S(StageNeg(0)).FS_STR_Wall
-                    DS.Return_TempUserCode(StagePos(0), user_code_index, UserCodeUsedMultipleCodes)
+                    DS.Return_TempUserCode(StageNeg(0), user_code_index, UserCodeUsedMultipleCodes)
                     If UserCodeUsedMultipleCodes.S(0).UseWallFS Then
                         UseOldSoilCode = True
                         NewSafetyFactor = UserCodeUsedMultipleCodes.S(0).F_Wall
@@ -224,7 +224,7 @@ Namespace DEEPEX2014
                     OptStatus = RcOptimizer.OptimizeConcreteSection(CSect, CheckBothFaces, MOD_Concrete.ConcreteCodes(DS.ConcCodeIndex), DS.ConcCodeIndex, DS.ExamineHighSeismicReinfRequire, DS.ProjectInfo, 1, False, SafetyFactorsInParts, LoadsInParts, BarDiaMIN, bardiamax, P3.RebarSteel, P3.Concrete, ECHO1, DS.SizeStandard, False, False, 1, -1, -1, False)
                     If OptStatus Then
                         CSect.Copy(NewSection.Diaphragm(0))
-                        STR2 = RETURN_WallStringSTR(DS.GetWallSection(iCriticalStage, P3), vbCrLf, DS.ProjectInfo.UnitSystem, DS.ProjectInfo, DS, iCriticalStage, True, P3)
+                        STR2 = RETURN_WallStringSTR(NewSection, vbCrLf, DS.ProjectInfo.UnitSystem, DS.ProjectInfo, DS, iCriticalStage, True, P3)
                         Change_Result = "Old wall section was: " & vbCrLf & STRold & vbCrLf
                         Change_Result &= "Optimized wall section is:"
                         Change_Result = Change_Result & vbCrLf & STR2
@@ -239,8 +239,8 @@ Namespace DEEPEX2014
                 DetermineCriticalWallOrWallementSingleDSsteelSEC(iW, IsWallElementB, MyN, DS, TEST, ALREADYDONE, FS_TEMP, WCRIT, SteelCritFound)
                 ' For a wall element, the force arrays from the earlier critical-stage call are
                 ' kept. LbNeg and LbPos stay 0 until they are defaulted to 1 below.
+                MOD_Walls.CopyWallSection(DS.GetWallSection(WCRIT, P3), NewSection, True, True, True)
                 If Not IsWallElementB Then
-                    MOD_Walls.CopyWallSection(DS.GetWallSection(WCRIT, P3), NewSection, True, True, True)
                     MOD_Redesign.Redesign_Wall_DetCriticalFull(DS.Staging(WCRIT).Wres, DS, MomentPos, MomentNeg, AxialPos, AxialNeg, ElemNeg, ElemPos, StageNeg, StagePos, CritIndex, WCRIT, NewSection, P3.GeneralInfo)
                     DetermineUnbracedLengthsAtWallElevation(DS, WCRIT, StageNeg(0), StagePos(0), ElemNeg(0), ElemPos(0), LbNeg, LbPos, P3)
                 End If
@@ -279,7 +279,7 @@ Namespace DEEPEX2014
                     NewSafetyFactor = 1
                     If Not IsServiceCode Then
                         If DS.Staging(0).S(StageNeg(0)).UseWallFS Then NewSafetyFactor = DS.Staging(0).S(StageNeg(0)).FS_STR_Wall
-                        DS.Return_TempUserCode(StagePos(0), user_code_index, UserCodeUsedMultipleCodes)
+                        DS.Return_TempUserCode(StageNeg(0), user_code_index, UserCodeUsedMultipleCodes)
                         If UserCodeUsedMultipleCodes.S(0).UseWallFS Then
                             UseOldSoilCode = True
                             NewSafetyFactor = UserCodeUsedMultipleCodes.S(0).F_Wall
@@ -287,7 +287,7 @@ Namespace DEEPEX2014
                     End If
                     If Not IsServiceCode Then
                         If DS.Staging(0).S(StageNeg(0)).UseWallFS Then NewSafetyFactor = DS.Staging(0).S(StageNeg(0)).FS_STR_Wall
-                        DS.Return_TempUserCode(StagePos(0), user_code_index, UserCodeUsedMultipleCodes)
+                        DS.Return_TempUserCode(StageNeg(0), user_code_index, UserCodeUsedMultipleCodes)
                         If UserCodeUsedMultipleCodes.S(0).UseWallFS Then
                             UseOldSoilCode = True
                             NewSafetyFactor = UserCodeUsedMultipleCodes.S(0).F_Wall
@@ -360,7 +360,7 @@ Namespace DEEPEX2014
                         Else
                             If DS.Staging(WCRIT).S(StagePos(0)).SheetPileCorrosionSettings.ExamineCorrosion Then
                                 AdjustedBeamC = Nothing
-                                SheetPile_AM1 = DS.Staging(WCRIT).S(StageNeg(0)).SheetPileCorrosionSettings.AdjustSheetBeamProperties(AdjustedBeamC, DS.Staging(WCRIT).Wres.RES.EL(ElemPos(0)), DS.Staging(WCRIT).S(StagePos(0)), StagePos(0), NewSection.Sheet, ST1, DS.Staging(WCRIT).MyWall.X, CorrosionReport, DS.ProjectInfo)
+                                SheetPile_AM1 = DS.Staging(WCRIT).S(StagePos(0)).SheetPileCorrosionSettings.AdjustSheetBeamProperties(AdjustedBeamC, DS.Staging(WCRIT).Wres.RES.EL(ElemPos(0)), DS.Staging(WCRIT).S(StagePos(0)), StagePos(0), NewSection.Sheet, ST1, DS.Staging(WCRIT).MyWall.X, CorrosionReport, DS.ProjectInfo)
                             End If
                         End If
 
@@ -396,7 +396,7 @@ Namespace DEEPEX2014
                         ' length arguments.
                         OptStatus = CBool(MOD_Walls.Redesign_Wall_TimberSheetPile(NewSection, StageNeg(0), ElemNeg(0), StagePos(0), ElemPos(0), D1.Lx, D1.Lx, DS.TimberCodeIndex, DS.DEEP_RED, DS.ProjectInfo.UnitSystem, DS, WCRIT, DS.Staging(WCRIT).Wres, True, P3))
                         If OptStatus Then
-                            STR2 = RETURN_WallStringSTR(DS.GetWallSection(WCRIT, P3), vbCrLf, DS.ProjectInfo.UnitSystem, DS.ProjectInfo, DS, WCRIT, True, P3)
+                            STR2 = RETURN_WallStringSTR(NewSection, vbCrLf, DS.ProjectInfo.UnitSystem, DS.ProjectInfo, DS, WCRIT, True, P3)
                             Change_Result = "Old wall section was: " & vbCrLf & STRold & vbCrLf
                             Change_Result &= "Optimized wall section is:" & vbCrLf
                             Change_Result &= STR2
