@@ -114,11 +114,11 @@ Partial Module MOD_DesignSections
                 Next
             End If
         Next
-        ' Leaving here skips ender, so the indices are not clamped and can still be -1 when no
+        ' With no wall elements this jumps to ender, so the indices are still clamped when no
         ' wall matched.
-        If DS.WallElements.Count = 0 Then Exit Sub
+        If DS.WallElements.Count = 0 Then GoTo ender
         For WallNumber = 0 To DS.WallElements.Count - 1
-            If DS.WallElements(WallNumber).WallProperty(es) = MyIndex Then
+            If DS.WallElements(WallNumber).WallProperty(MyN) = MyIndex Then
                 i += 1
                 Item_Index.Add(WallNumber)
                 Item_IsWallElementB.Add(True)
@@ -210,12 +210,12 @@ ender:
                 Item_IsWallElementB.Add(False)
                 If DS.Staging(WallNumber).Wres.RES.STRmax > STRmax Then
                     iWmax = WallNumber
-                    IsWallElementB = False
+                    isWallElementBmax = False
                     STRmax = DS.Staging(WallNumber).Wres.RES.STRmax
                 End If
                 If DS.Staging(WallNumber).Wres.RES.STRmaxM > STRmax Then
                     iWmax = WallNumber
-                    IsWallElementB = False
+                    isWallElementBmax = False
                     STRmax = DS.Staging(WallNumber).Wres.RES.STRmaxM
                 End If
             End If
@@ -229,12 +229,12 @@ ender:
                     Item_IsWallElementB.Add(True)
                     If DS.WallElements(WallNumber).STRmaxST(s) > STRmax Then
                         iWmax = WallNumber
-                        IsWallElementB = True
+                        isWallElementBmax = True
                         STRmax = DS.WallElements(WallNumber).STRmaxST(s)
                     End If
                     If DS.WallElements(WallNumber).STRmaxMST(s) > STRmax Then
                         iWmax = WallNumber
-                        IsWallElementB = True
+                        isWallElementBmax = True
                         STRmax = DS.WallElements(WallNumber).STRmaxMST(s)
                     End If
                 End If
@@ -351,7 +351,7 @@ ender:
             ' leaving, so the clamp at ender is always reached.
             If DS(m).WallElements.Count = 0 Then Continue For
             For WallNumber = 0 To DS(m).WallElements.Count - 1
-                If DS(m).WallElements(WallNumber).WallProperty(es) = MyIndex Then
+                If DS(m).WallElements(WallNumber).WallProperty(MyN) = MyIndex Then
                     i += 1
                     ReDim Preserve Item_Index(i), Item_DS(i), Item_IsWallElementB(i)
                     Item_Index(i) = WallNumber
