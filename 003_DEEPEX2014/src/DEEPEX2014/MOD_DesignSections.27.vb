@@ -84,10 +84,10 @@ Partial Module MOD_DesignSections
 
                 If X >= x1 And X <= x2 Then
                     'GetTheValue
-                    'add gsTAB*Wdead/spacing +  GSTAB*Flvfavor*WLive
+                    'add gsTAB*Wdead/spacing +  Flvfavor*WLive
                     wEQ = tempUserCode.S(0).F_gSTAB * Slabs(DS.Supports(J).Index).W / DS.Supports(J).S + tempUserCode.S(0).F_LVfavor * DS.Supports(J).wL(MyN)
                     tempECHO &= MYspace & "* Slab " & J & " EL= " & DS.Supports(J).Z & "(center), use vertical stress at x= " & X & ", bottom of slab at: " & SlabBot & vbCrLf
-                    tempECHO &= MYspace & "*      w= F_Gstab x Wdead/ Spacing + F_Gstab x F_LVfavor x Wlive= " & tempUserCode.S(0).F_gSTAB & " x" & Math.Round(Slabs(DS.Supports(J).Index).W, 4) & "/" & Math.Round(DS.Supports(J).S, 3) & " + " & tempUserCode.S(0).F_gSTAB & "x" & tempUserCode.S(0).F_LVfavor & "x" & DS.Supports(J).wL(MyN) & "= " & Math.Round(wEQ, 5) & vbCrLf & vbCrLf
+                    tempECHO &= MYspace & "*      w= F_Gstab x Wdead/ Spacing + F_LVfavor x Wlive= " & tempUserCode.S(0).F_gSTAB & " x" & Math.Round(Slabs(DS.Supports(J).Index).W, 4) & "/" & Math.Round(DS.Supports(J).S, 3) & " + " & tempUserCode.S(0).F_LVfavor & "x" & DS.Supports(J).wL(MyN) & "= " & Math.Round(wEQ, 5) & vbCrLf & vbCrLf
                     ' Every slab whose span covers X adds to the total, so stacked plug slabs
                     ' accumulate.
                     Vstress += wEQ
