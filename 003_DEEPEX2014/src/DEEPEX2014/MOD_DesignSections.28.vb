@@ -96,7 +96,7 @@ Partial Module MOD_DesignSections
                     DS.Staging(myWs).Wres.DXenvN(outs) = Math.Min(DS.Staging(myWs).Wres.DXenvN(outs), DS.Staging(myWs).Wres.dx(outs, stg))
                     DS.Staging(myWs).Wres.DXenvP(outs) = Math.Max(DS.Staging(myWs).Wres.DXenvP(outs), DS.Staging(myWs).Wres.dx(outs, stg))
                     DS.Staging(myWs).Wres.RES.VIenvN(outs) = Math.Min(DS.Staging(myWs).Wres.RES.VIenvN(outs), DS.Staging(myWs).Wres.RES.VI(outs, stg))
-                    DS.Staging(myWs).Wres.RES.VJenvP(outs) = Math.Max(DS.Staging(myWs).Wres.RES.VJenvP(outs), DS.Staging(myWs).Wres.RES.VI(outs, stg))
+                    DS.Staging(myWs).Wres.RES.VIenvP(outs) = Math.Max(DS.Staging(myWs).Wres.RES.VIenvP(outs), DS.Staging(myWs).Wres.RES.VI(outs, stg))
                 Next outs
                 ' Support reactions do not depend on the wall being looped, so they are folded in
                 ' only on wall 0's pass.
@@ -258,7 +258,7 @@ Partial Module MOD_DesignSections
                 Call Update_TXTbox(TXT_Up, Calc_Message)
                 If MyScratch IsNot Nothing Then MyScratch.WriteMSG(MySpaceS & "* 7.1.A Calculate settlements for left wall for all stages.")
                 myMSG = ""
-                Call CALC_SETTLEMENTS_ALLstages(DS.Staging(ThisWall).S, DS.Supports, DS.Staging(ThisWall).Wres, tempMyB, 0, DS.ProjectInfo.UnitSystem, tempSoils, tempUserCode, DS, DS.UseCustomLineMode, myMSG, MySpaceS & vbTab, DS.EquationInclude.IncludeCloughEquations, DS.Staging(ThisWall).MyWall, dsindex, P3)
+                Call CALC_SETTLEMENTS_ALLstages(DS.Staging(ThisWall).S, DS.Supports, DS.Staging(ThisWall).Wres, tempMyB, ThisWall, DS.ProjectInfo.UnitSystem, tempSoils, tempUserCode, DS, DS.UseCustomLineMode, myMSG, MySpaceS & vbTab, DS.EquationInclude.IncludeCloughEquations, DS.Staging(ThisWall).MyWall, dsindex, P3)
                 If MyScratch IsNot Nothing Then MyScratch.WriteMSG(myMSG)
                 myMSG = ""
             Catch ex As Exception
