@@ -582,7 +582,7 @@ Partial Module MOD_DesignSections
 
                             For i = 0 To tempN
                                 If DS(c).Staging(aa).S(i) Is Nothing Then
-                                    DS(c).Staging(1).S(aa) = New Stage
+                                    DS(c).Staging(aa).S(i) = New Stage
                                 End If
                                 n = DS(c).Staging(aa).S(i).StringToStage(InputText, n, DS(c).Staging(aa).S(i), MyVER, DIVchar, DS(c))
                             Next
@@ -1210,6 +1210,7 @@ Partial Module MOD_DesignSections
                 ' The train XML starts three characters after n. It ends just before a dagger
                 ' marker.
                 TagStart = TagStart + 3
+                TagExtraChars = 0
                 Dim it As Object = InputText.IndexOf(DAGGER_SYMBOL, n)
                 If it < 0 Then
                     ' If there is no dagger, a two-character marker is searched for. TagExtraChars
@@ -1810,11 +1811,11 @@ Partial Module MOD_DesignSections
                     P3.MapRef.DeleteTemporaryMapFile()
                     My.Computer.FileSystem.CopyFile(TempOutputDirectory, MapReference.MapDirectory + MapReference.MapImageFileName)
 
-                    Dim dd As New IO.StreamReader(MapReference.MapDirectory + MapReference.MapImageFileName)
-
-                    Dim img As Bitmap = Image.FromStream(dd.BaseStream)
-                    dd.Close()
-                    P3.MapRef.Img = img
+                    Using dd As New IO.StreamReader(MapReference.MapDirectory + MapReference.MapImageFileName)
+                        Using src As Image = Image.FromStream(dd.BaseStream)
+                            P3.MapRef.Img = New Bitmap(src)
+                        End Using
+                    End Using
                 End If
 
             Catch ex As Exception
@@ -1927,6 +1928,11 @@ Partial Module MOD_DesignSections
 
             Catch ex As Exception
                 i = i
+                Try
+                    FRM_Reports.defaultTemplate.defaultTemplate()
+                Catch ex2 As Exception
+
+                End Try
             End Try
 
             n = TEMPint + 2
