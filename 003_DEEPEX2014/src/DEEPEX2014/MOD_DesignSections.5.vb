@@ -152,7 +152,7 @@ Partial Module MOD_DesignSections
                     Else
                         DumSTR = DumSTR &
                             "Pile Diam: " & Math.Round(MyWL.Diaphragm(0).H, 2) & " " & UL2 & ", @" & Math.Round(MyWL.S, 2) & " " & UL & " O.C." & vbNewLine &
-                            "Ft" & DMstr & " = " & Math.Round(MyWL.FcTP, 2) & "% of Fc" & DMstr & "' , Fc" & DMstr & "= " & Math.Round(MyWL.Fc, 2) & UFy
+                            "Ft" & DMstr & " = " & Math.Round(MyWL.FcTP, 2) & "% of Fc" & DMstr & ", Fc" & DMstr & "= " & Math.Round(MyWL.Fc, 2) & UFy
                     End If
                 End If
 
@@ -170,18 +170,18 @@ Partial Module MOD_DesignSections
                             "Fy" & DMstr & "Beam = " & Math.Round(MyWL.FySteel, 2) & " " & UFy & ", Fc" & DMstr & "= " & Math.Round(MyWL.Fc, 2) & UFy
                     ' A negative UnreinforcedConcMatIndex means no separate material. Otherwise it
                     ' indexes P3.Concrete.
-                    If MyWL.UnreinforcedConcMatIndex >= 0 Then DumSTR = DumSTR & vbNewLine & "Unreinforced piles Fc' = " & Math.Round(P3.Concrete(MyWL.UnreinforcedConcMatIndex).Fc, 2) & DMstr
+                    If MyWL.UnreinforcedConcMatIndex >= 0 Then DumSTR = DumSTR & vbNewLine & "Unreinforced piles Fc' = " & Math.Round(P3.Concrete(MyWL.UnreinforcedConcMatIndex).Fc, 2) & UFy
 
                 Else
                     If MyWL.UsePlainConcrete = False Then
                         DumSTR = DumSTR &
                             "Pile Diam: " & Math.Round(MyWL.Diaphragm(0).H, 2) & " " & UL2 & ", " & Math.Round(MyWL.Diaphragm(0).RStop(0).N, 2) & " Rebars " & MyWL.Diaphragm(0).RStop(0).R.Name & ", @" & Math.Round(MyWL.S, 2) & " " & UL & " O.C." & vbNewLine &
                             "Fy" & DMstr & "Rebars = " & Math.Round(MyWL.FyRebar, 2) & " " & UFy & ", Fc" & DMstr & "= " & Math.Round(MyWL.Fc, 2) & UFy
-                        If MyWL.UnreinforcedConcMatIndex >= 0 Then DumSTR = DumSTR & vbNewLine & "Unreinforced piles Fc' = " & Math.Round(P3.Concrete(MyWL.UnreinforcedConcMatIndex).Fc, 2) & DMstr
+                        If MyWL.UnreinforcedConcMatIndex >= 0 Then DumSTR = DumSTR & vbNewLine & "Unreinforced piles Fc' = " & Math.Round(P3.Concrete(MyWL.UnreinforcedConcMatIndex).Fc, 2) & UFy
                     Else
                         DumSTR = DumSTR &
                             "Pile Diam: " & Math.Round(MyWL.Diaphragm(0).H, 2) & " " & UL2 & ", @" & Math.Round(MyWL.S, 2) & " " & UL & " O.C." & vbNewLine &
-                            "Ft" & DMstr & " = " & Math.Round(MyWL.FcTP, 2) & "% of Fc" & DMstr & "' , Fc" & DMstr & "'= " & Math.Round(MyWL.Fc, 2) & UFy
+                            "Ft" & DMstr & " = " & Math.Round(MyWL.FcTP, 2) & "% of Fc" & DMstr & ", Fc" & DMstr & "= " & Math.Round(MyWL.Fc, 2) & UFy
                     End If
                 End If
 
@@ -189,7 +189,7 @@ Partial Module MOD_DesignSections
                 If MyWL.UseReinforcement = False Then
                     DumSTR = DumSTR &
                             "Pile: " & MyWL.Beam.DES & ", " & SxxStr & Math.Round(MyWL.Beam.Sxx, 2) & " " & TL & ", @" & Math.Round(MyWL.S, 2) & " " & UL & " O.C." & vbNewLine &
-                            "Fy" & DMstr & "Beam = " & Math.Round(MyWL.FySteel, 2) & " " & UFy & ", Fc" & DMstr & "'= " & Math.Round(MyWL.Fc, 2) & UFy
+                            "Fy" & DMstr & "Beam = " & Math.Round(MyWL.FySteel, 2) & " " & UFy & ", Fc" & DMstr & "= " & Math.Round(MyWL.Fc, 2) & UFy
                 Else
                     If MyWL.UsePlainConcrete = False Then
                         DumSTR = DumSTR &
@@ -325,9 +325,9 @@ Partial Module MOD_DesignSections
 
                 If SupKind = 0 Then TL = "Free earth"
                 If DS.Staging(Windex).S(MyN).CALTRANS_Settings.UseCantileverDeflectionMethod = True And SupKind = 0 Then
-                    SupMsg = ": CALTRANS - D_Fix=" & Math.Round(DS.Staging(Windex).S(MyN).CALTRANS_Settings.DoFixDepthPercent, 1) & "%)"
+                    SupMsg = ": CALTRANS - D_Fix=" & Math.Round(DS.Staging(Windex).S(MyN).CALTRANS_Settings.DoFixDepthPercent, 1) & "%"
                 End If
-                TL = TL & SupMsg & vbNewLine
+                If Not TL.EndsWith(vbNewLine) Then TL = TL & SupMsg & vbNewLine
             End If
 
 
