@@ -283,7 +283,7 @@ Partial Module MOD_DesignSections
                     If Not MyWL.UnreinforcedConcMatIndex < 0 Then
                         ' A negative index means no unreinforced concrete is assigned. Any other
                         ' index must exist in P3.Concrete.
-                        MyStr &= vbCrLf & "Unreinforced piles Fc' = " & Math.Round(P3.Concrete(MyWL.UnreinforcedConcMatIndex).Fc, 2) & SheetFyString
+                        MyStr &= vbCrLf & "Unreinforced piles Fc' = " & Math.Round(P3.Concrete(MyWL.UnreinforcedConcMatIndex).Fc, 2) & UnitStress
                     End If
                 Else
                     If Not MyWL.UsePlainConcrete Then
@@ -300,7 +300,7 @@ Partial Module MOD_DesignSections
 
                         '2023.05.03 - also display infor for unreinforced piles of secant wall:
                         If Not MyWL.UnreinforcedConcMatIndex < 0 Then
-                            MyStr &= vbCrLf & "Unreinforced piles Fc' = " & Math.Round(P3.Concrete(MyWL.UnreinforcedConcMatIndex).Fc, 2) & SheetFyString
+                            MyStr &= vbCrLf & "Unreinforced piles Fc' = " & Math.Round(P3.Concrete(MyWL.UnreinforcedConcMatIndex).Fc, 2) & UnitStress
                         End If
 
                         If MyWL.Diaphragm(0).UseFiberReinforcement Then
