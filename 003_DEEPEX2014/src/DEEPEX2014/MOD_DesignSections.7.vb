@@ -274,7 +274,7 @@ Partial Module MOD_DesignSections
 
                         UPsec = UPsec + 1
                         ReDim Preserve Wsec(UPsec)
-                        DS(L).Staging(SUB1).MyWall.MyRT_WallIndex = UPrt
+                        DS(L).Staging(SUB1).MyWall.MyWallIndex = UPsec
                         DS(L).Staging(SUB1).MyWall.MyRT_WallIndex = 0
                         DS(L).Staging(SUB1).MyWall.UseRT_Wall = False
                         Wsec(UPsec).Name = DS(L).Staging(SUB1).MyWall.Name
@@ -302,6 +302,8 @@ Partial Module MOD_DesignSections
                 P3.RT_WallSections.Clear()
                 P3.RT_WallSections.Add(New MOD_RT_WALL.RT_Wall)
                 UPrt = 0
+                SUB1 = 0
+                L = 0
                 MOD_RT_WALL.Copy_RT_Wall(DS(L).Staging(SUB1).RT_Wal, RTsec(UPrt))
             End If
         Catch ex As Exception
@@ -321,7 +323,10 @@ Partial Module MOD_DesignSections
         Dim UBs As Integer, MyU3 As Integer
         Dim mmm As MOD_Materials.StructuralMaterial
         Dim K As Boolean, II As Integer
-        ' An empty or Nothing list leaves its upper bound at the Integer default of 0.
+        ' An empty or Nothing list leaves its upper bound at -1, so the first append creates index 0.
+        UBc = -1
+        UBr = -1
+        UBs = -1
         Try
             UBc = P3.Concrete.GetUpperBound(0)
         Catch ex As Exception
@@ -379,9 +384,9 @@ LN50:
                 ' Check for rebar steel
                 MOD_Materials.ResetMat(mmm)
                 mmm.Type = 2
-                ' The rebar entry is keyed on FySteel and Esteel, the same values used for the
-                ' steel-section entry below.
-                mmm.Ft(0) = WL(ss).FySteel
+                ' The rebar entry is keyed on FyRebar and Esteel. The steel-section entry below
+                ' uses FySteel.
+                mmm.Ft(0) = WL(ss).FyRebar
                 mmm.E = WL(ss).Esteel
                 MyU3 = UBr
                 nn = 0
