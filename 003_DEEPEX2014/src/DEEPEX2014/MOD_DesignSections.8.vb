@@ -272,6 +272,7 @@ NxtMat_Conc:
                 ResetMat(mm)
                 mm.Type = 2
                 mm.Ft(0) = TB(i1).FyRebar
+                mm.v = 0.3
                 If mm.Ft(0) = 0 Then
                     mm.Ft(0) = P3.RebarSteel(0).Ft(0)
                     TB(i1).RebarMatIndex = 0
