@@ -247,6 +247,7 @@ Partial Module MOD_DesignSections
 
             If P3.ExtrudedStructures.Count > 0 Then
                 For Each [Structure] As ExtrudedStructure In P3.ExtrudedStructures
+                    Try
                     If [Structure].IntersectsWithCrossSection(WallX, WallY, THETArad, LeftBound, RightBound) Then
                         If [Structure].IsActive(MyN) Then
                             Dim tempSXETS As Double = SX_ETS
@@ -256,6 +257,9 @@ Partial Module MOD_DesignSections
                             SX_ETS += tempSXETS
                         End If
                     End If
+                    Catch exStructure As Exception
+
+                    End Try
                 Next
             End If
         Catch ex As Exception
@@ -301,8 +305,8 @@ Partial Module MOD_DesignSections
     End Function
 
     ''' <summary>
-    ''' Sums the factored horizontal stress of all footings active in stage MyN. An exception ends
-    ''' the loop, and the sum reached so far is returned.
+    ''' Sums the factored horizontal stress of all footings active in stage MyN. A footing that
+    ''' throws adds 0, and the loop goes on with the next footing.
     ''' </summary>
     Public Function Calc_SX3D_Footings_AtPoint(ByRef MyN As Integer, ByRef FT As List(Of Footing), ByRef ST As Stage, ByRef x As Double, ByRef y As Double, ByRef z As Double, ByVal IgnoreSide As Integer, ByRef THETArad As Double, ByRef MyW As WallInstance, ByRef v As Double, ByVal DR_Side As Integer, ByRef DS As DesignSection, ByRef tempUserCode As General_SoilCode, ByRef SoilCase1 As Integer, ByRef EchoString As String, ByRef UseStandardFactorB As Boolean, ByRef StandardFactor As Double, ByRef tempWarningMindlin As Boolean, ByRef P3 As Project3D_Deep)
 
@@ -311,8 +315,8 @@ Partial Module MOD_DesignSections
         Dim SX As Double
         Dim SX_FT As Double
 
-        Try
-            For i = 0 To FT.Count - 1 Step 1
+        For i = 0 To FT.Count - 1 Step 1
+            Try
 
                 ' These are reset on every pass, so an inactive footing adds 0 and never reuses
                 ' the previous footing's factor.
@@ -332,11 +336,10 @@ Partial Module MOD_DesignSections
                 End If
                 SX += SX_FT
 
-            Next
+            Catch e As Exception
 
-        Catch e As Exception
-
-        End Try
+            End Try
+        Next
 
         Return SX
 
