@@ -56,6 +56,7 @@ Public Module MOD_Draw2DPlan
 
         'Check if I am active
         If Not S.IsActive(MyN) Then
+            MyBrush.Dispose()
             MyBrush = New HatchBrush(HatchStyle.DiagonalCross, Drawing.Color.LightGray, Drawing.Color.Khaki)
             MyB.Color = Drawing.Color.Black
             Mypen.Color = Drawing.Color.LightGray
@@ -107,8 +108,8 @@ Public Module MOD_Draw2DPlan
 
                 ' Only the two corners at Ymin are tested. In the first branch these are Xmin and
                 ' Xmax, so these tests never exit there.
-                If x(0) <= MyG.Xmin And x(1) <= MyG.Xmin Then Exit Sub
-                If x(0) >= MyG.Xmax And x(1) >= MyG.Xmax Then Exit Sub
+                If x(0) <= MyG.Xmin And x(1) <= MyG.Xmin Then GoTo ReleaseGdi
+                If x(0) >= MyG.Xmax And x(1) >= MyG.Xmax Then GoTo ReleaseGdi
 
                 'Prepare points
                 Dim myGRP As New Drawing2D.GraphicsPath
@@ -143,8 +144,14 @@ Public Module MOD_Draw2DPlan
                 MyStr = Math.Round(S.Qz(1, MyN), 2) & " " & MyI.UnitS
                 g.DrawString(MyStr, FS, MyB, xp(2) - 20, yp(2) + 40)
 
+                myGRP.Dispose()
             End With
         End With
+ReleaseGdi:
+        MyBrush.Dispose()
+        Mypen.Dispose()
+        FS.Dispose()
+        MyB.Dispose()
 
     End Sub
 
@@ -1093,6 +1100,10 @@ SkipRv:
         If ResetPath Then GRPD = New Drawing2D.GraphicsPath
         ' With ResetPath True the path holds only this beam, otherwise beams accumulate.
         GRPD.AddPath(myGRP, False)
+        myGRP.Dispose()
+        mypen.Dispose()
+        MyPenB.Dispose()
+        MyBrush.Dispose()
 
     End Sub
 
@@ -1225,38 +1236,45 @@ SkipRv:
         Dim MSB As New SolidBrush(MyColor)
         Try
             Call PER.GenerateGraphicsPath(NN, NV, MyG, MyI, Xo, YO, SCLP, myGRP, MyOffset)
-            g.DrawPath(New Pen(MyColor) With {.DashStyle = DashStyle.Dash}, myGRP)
+            Using DashPen As New Pen(MyColor) With {.DashStyle = DashStyle.Dash}
+                g.DrawPath(DashPen, myGRP)
+            End Using
             PER.DetectPath.GRP = New Drawing2D.GraphicsPath
             ' Widen turns the outline into a band 2 px wide. It is done after drawing because it
             ' changes myGRP in place, and it makes only the area near the line clickable, not the
             ' interior.
-            myGRP.Widen(New Pen(Drawing.Color.Blue, 2.0!))
+            Using WidenPen As New Pen(Drawing.Color.Blue, 2.0!)
+                myGRP.Widen(WidenPen)
+            End Using
             PER.DetectPath.GRP.AddPath(myGRP, True)
         Catch ex As Exception
 
         End Try
+        myGRP.Dispose()
+        MSB.Dispose()
 
     End Sub
 
     ''' <summary>
-    ''' Sums AreaUnderLineSegment from point 0 up to point nP - 1. Point nP does not enter the sum.
+    ''' Sums AreaUnderLineSegment along every edge from point 0 to point nP and back to point 0.
     ''' A total of zero, a single point, or an empty list all count as clockwise.
     ''' </summary>
     Public Function Path_IsClockWise(ByRef p As List(Of Dpoint)) As Boolean
         Dim MyOut As Boolean = False
         Dim nP As Integer = p.Count - 1
         Dim S As Double
-        If nP = 0 Then Return True
+        If nP <= 0 Then Return True
         Dim X0, Y0, X1, Y1 As Double
         X0 = p(0).X
         Y0 = p(0).Y
-        For I = 1 To nP - 1
+        For I = 1 To nP
             X1 = p(I).X
             Y1 = p(I).Y
             S = S + Mod_Math.AreaUnderLineSegment(X0, Y0, X1, Y1)
             X0 = X1
             Y0 = Y1
         Next
+        S = S + Mod_Math.AreaUnderLineSegment(X0, Y0, p(0).X, p(0).Y)
         If S >= 0 Then MyOut = True
         Return MyOut
     End Function
@@ -2592,7 +2610,7 @@ L1:
                                 Case Is = Mod_SupportElement.enumSupportElementType.STEELPLATE
                                     ImI = TR.Nodes(I2).Nodes(12).ImageIndex
                                 Case Is = Mod_SupportElement.enumSupportElementType.ANCHOR
-                                    ImI = TR.Nodes(I2).Nodes(8).ImageIndex  'Anchor
+                                    ImI = TR.Nodes(I2).Nodes(6).ImageIndex  'Anchor
                                 Case Is = Mod_SupportElement.enumSupportElementType.STRUT
                                     ImI = TR.Nodes(I2).Nodes(7).ImageIndex  'Struts
                                 Case Is = 0
