@@ -145,6 +145,7 @@ Partial Module MOD_DrawDeepEX2D
                   System.Drawing.Drawing2D.HatchStyle.OutlinedDiamond, Color.Violet, Color.White)
                     If LS1.Count > 0 Then DrawWaterSealTunnel(gr, LS1, MyG, Xo, Yo, hatchBrush2, Pens.BlueViolet)
                     If LS2.Count > 0 Then DrawWaterSealTunnel(gr, LS2, MyG, Xo, Yo, hatchBrush2, Pens.BlueViolet)
+                    hatchBrush2.Dispose()
 
                 End If
             End If
@@ -161,7 +162,7 @@ Partial Module MOD_DrawDeepEX2D
             'and now draw
 
             gr.FillPath(MyFillBrush, MyPATH)
-            gr.DrawPath(Pens.Black, MyPATH)
+            gr.DrawPath(MyPEN, MyPATH)
         End Sub
         Public Shared Sub DrawSegmentalRightLayoutView(ByRef gr As Graphics, ByRef MyG As GraphSetting, ByRef Xc As Double, ByRef yC As Double, ByRef MyI As ProjectInformation,
                                                        ByRef o As TunnelRingTemplate, ByRef AngOffsetDEG As Double, ByRef TD As TunnelSegmentSectionHolder, ByRef Xo As Integer, ByRef Yo As Integer)
@@ -342,6 +343,7 @@ Partial Module MOD_DrawDeepEX2D
                 Dim p As SegmentalLiningPositioned = o.SEGS(i)
                 DrawSegmentalPanelTopView(gr, MyG, Nc, MyI, p, TD, MyFillBrush, Xo, Yo, AngOffsetDEG, RotationFromXaxisRad)
             Next
+            MyFillBrush.Dispose()
 
         End Sub
     End Class
