@@ -656,6 +656,7 @@ Partial Module MOD_DrawDeepEX2D
                 MyNcount = MyNcount + 1
             Next i
 
+            MyBrush.Dispose()
         End Sub
 #End Region
 
