@@ -39,6 +39,7 @@ Partial Module MOD_DrawDeepEX2D
             Dim ValueJ As Double
 
             Dim Xtitle As String
+            Dim MinorGridXForMoment As Boolean = False
 
             Dim Section_thickness As Double = P3.WallSections(MyWinst.MyWallIndex).S
 
@@ -260,6 +261,7 @@ Partial Module MOD_DrawDeepEX2D
                         End Select
 
                         GS.UseMinorGridX = True
+                        MinorGridXForMoment = True
 
                         maxX = maxX
                     Case 5
@@ -417,7 +419,7 @@ Partial Module MOD_DrawDeepEX2D
             GS.UseMajorGridY = True
             GS.UseMajorTickX = True
             GS.UseMajorTickY = True
-            GS.UseMinorGridX = False
+            GS.UseMinorGridX = MinorGridXForMoment
             GS.UseMinorGridY = False
             GS.UseMinorTickX = False
             GS.UseMinorTickY = False
@@ -517,7 +519,7 @@ Partial Module MOD_DrawDeepEX2D
         End Sub
 
         Public Shared Sub SetGraphScaleY(ByRef target As Object, ByRef GS As MODgraphs.GraphSetting, ByVal Xo As Integer, ByVal Yo As Integer, ByRef MyInfo As MODprojectInfo.ProjectInformation)
-            GS.ScaleY = (target - Yo) / (MyInfo.Top - MyInfo.Bottom)
+            GS.ScaleY = (target.Height - Yo) / (MyInfo.Top - MyInfo.Bottom)
             ' Pixels per unit of elevation, leaving 50 px below the plot. Height 650, Yo 100, Ymax
             ' 20 and Ymin -40 give 500 / 60, about 8.33. Ymax and Ymin must already be set and
             ' must differ. target is late bound and must expose Height.
@@ -562,7 +564,7 @@ Partial Module MOD_DrawDeepEX2D
                     Else
                         Dim WallCount As Integer = DS.GetNumberOfWalls()
                         Dim ElTempLeft As Double = Math.Min(DS.Staging(0).S(MyNst).SurfaceL(DS.Staging(0).S(MyNst).SurfaceL.GetUpperBound(0)).Y, DS.Staging(0).S(MyNst).SurfaceR(0).Y)
-                        Dim ElRightEL As Double = Math.Min(DS.Staging(1).S(MyNst).SurfaceL(DS.Staging(WallCount).S(MyNst).SurfaceL.GetUpperBound(0)).Y, DS.Staging(WallCount).S(MyNst).SurfaceR(0).Y)
+                        Dim ElRightEL As Double = Math.Min(DS.Staging(WallCount).S(MyNst).SurfaceL(DS.Staging(WallCount).S(MyNst).SurfaceL.GetUpperBound(0)).Y, DS.Staging(WallCount).S(MyNst).SurfaceR(0).Y)
 
                         ' With walls, the lower of the two surface levels at the first wall is
                         ' compared with the same level at the last wall. The boring goes right
@@ -636,7 +638,7 @@ Partial Module MOD_DrawDeepEX2D
 
                     ' Converts the accumulated log offset into an absolute pixel X measured from
                     ' the project's left edge.
-                    xSptEND = MyXo + (DS.ProjectInfo.Left - MyG.Xmin) * MyG.ScaleX + xSptEND
+                    xSptEND = (DS.ProjectInfo.Left - MyG.Xmin) * MyG.ScaleX + xSpt
                     If MOD_GeotechTestGraph.GeotechTestGrapher.ResultsToBeDisplayed() Then
                         MOD_GeotechTestGraph.GeotechTestGrapher.DrawOnDS(g, DS, GeoTechData, MyG, MyXo, MyYo, xSptEND, MyB, SptWidth, MyFontMedium, MyFontSmall, 40, -1, -1)
                     End If
