@@ -272,9 +272,9 @@ Partial Public Class DrawDeepEX2D
         If MyDrawMyResults(4) = True Then
             lCount += 1
             Draw_NetWaterStresses(g, MyN, DS.Staging(0).Wres, MyG, GR1(lCount).ScaleX, MyXo, MyYo, GR1(lCount), MyFont, DS.ProjectInfo)
-            ' The right wall is drawn whenever UseRightWall is set, with no check on the wall
-            ' count.
-            If DS.UseRightWall = True Then
+            ' The right wall is drawn when UseRightWall is set and GetNumberOfWalls() is above
+            ' zero.
+            If DS.UseRightWall = True And DS.GetNumberOfWalls() > 0 Then
                 Draw_NetWaterStresses(g, MyN, DS.Staging(1).Wres, MyG, GR1(lCount).ScaleX, MyXo, MyYo, GR2(lCount), MyFont, DS.ProjectInfo)
             End If
         End If
@@ -347,8 +347,8 @@ Partial Public Class DrawDeepEX2D
 
         End If
 
-        ' The slot is used even when flood calculation is off. ShadeFlow is set only from the left
-        ' wall's CalculationMode.
+        ' The slot is used even when flood calculation is off. ShadeFlow is set when either wall
+        ' draws flow pressures and is passed on to the legend.
         If MyDrawMyResults(50) = True Then
             lCount += 1
 
@@ -372,6 +372,7 @@ Partial Public Class DrawDeepEX2D
 
             If DS.UseRightWall = True And DS.GetNumberOfWalls() > 0 Then
                 If DS.Staging(1).S(MyN).FloodSettings.CalculationMode > 0 Then
+                    ShadeFlow = True
                     If DS.Staging(1).MyWall.UseRT_Wall = False Then
                         GR1(lCount).ScaleY = MyG.ScaleY
                         Draw_FlowPressures(g, MyN, DS.Staging(1).Wres, MyG, GR1(lCount).ScaleX, MyXo, MyYo, GR2(lCount), MyFont, DS.ProjectInfo)
