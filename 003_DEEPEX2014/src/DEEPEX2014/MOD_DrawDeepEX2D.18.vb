@@ -283,6 +283,7 @@ Partial Module MOD_DrawDeepEX2D
 
             'next line
             If MyLine1 <> "" Then g.DrawString(MyLine1, MyFont, B, X1, Y1 - 20)
+            B.Dispose()
 
         End Sub
 
@@ -334,6 +335,7 @@ Partial Module MOD_DrawDeepEX2D
                 g.DrawString(MyLine, MyFont, B, X1, Y1)
 
             End If
+            B.Dispose()
         End Sub
 
 
@@ -576,6 +578,7 @@ Partial Module MOD_DrawDeepEX2D
             MyStr = MyStr + MyStr2
 
             g.DrawString(MyStr, MyFont, B, X1, Y1)
+            B.Dispose()
 
 
         End Sub
