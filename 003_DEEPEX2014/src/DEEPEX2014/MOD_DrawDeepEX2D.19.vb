@@ -133,6 +133,9 @@ Partial Module MOD_DrawDeepEX2D
                 Draw_NewSinglePointGraph(g, 0, DUMMY, MyWW.RES.EL, 1, MyG, DrawResultsSettings(1), SCLDraw, MyWW.RES.x, Xo, Yo, Show_MinMax, UnitLabel, 2, DrawResultsSettings(1).MyFillBrush, True, MyGS, MyDec, MyFont)
             End If
 
+            MyPenL.Dispose()
+            MybrushL.Dispose()
+            MybrushR.Dispose()
         End Sub
         ''' <summary>
         ''' Same layout as the total stress plot, using style 2. Neither side is negated, and no
@@ -173,6 +176,9 @@ Partial Module MOD_DrawDeepEX2D
 
             End If
 
+            MyPenL.Dispose()
+            MybrushL.Dispose()
+            MybrushR.Dispose()
         End Sub
 
         ''' <summary>
@@ -265,6 +271,9 @@ Partial Module MOD_DrawDeepEX2D
                 '*****************************************************************************************
             End If
 
+            MyPenL.Dispose()
+            MybrushL.Dispose()
+            MybrushR.Dispose()
         End Sub
         ''' <summary>
         ''' This plot differs from the others. It runs even when ReverseY is not set and passes Wnet
@@ -286,6 +295,9 @@ Partial Module MOD_DrawDeepEX2D
 
             Draw_NewSinglePointGraph(g, MyN, MyWW.Wnet, MyWW.RES.EL, 1, MyG, DrawResultsSettings(4), SCLDraw, MyWW.RES.x, Xo, Yo, Show_MinMax, UnitLabel, 2, DrawResultsSettings(4).MyFillBrush, False, MyGS, MyDec, MyFont)
 
+            MyPenL.Dispose()
+            MybrushL.Dispose()
+            MybrushR.Dispose()
         End Sub
 
         ''' <summary>
@@ -328,7 +340,9 @@ Partial Module MOD_DrawDeepEX2D
                 '*****************************************************************************************
             End If
 
-
+            MyPenL.Dispose()
+            MybrushL.Dispose()
+            MybrushR.Dispose()
         End Sub
     End Class
 End Module
