@@ -406,7 +406,7 @@ Partial Module MOD_DrawDeepEX2D
                     ' elevation to node i, at least 3 px high so short elements stay visible.
                     For i As Integer = 1 To MyWW.Nd
                         qyr = (CInt(Yo + (MyG.Ymax - MyWW.RES.EL(i)) * SCLY))
-                        Dim h As Integer = Math.Max(qy - qyr, 3)
+                        Dim h As Integer = Math.Max(qyr - qy, 3)
 
                         ' Nodes flagged DoNotUseBaseWall get no band, but qy still advances, so
                         ' the next band starts at this node.
