@@ -144,8 +144,8 @@ Partial Module MOD_DrawDeepEX2D
                         AxisMaxLen = Max(LeftTextMaxLen, 80)
 
                         ' With two or more walls, the right limit for the below-stacked axes is
-                        ' taken from half the distance between the first two walls.
-                        XaxisR = CInt(Xo + (0.5 * (DS.Staging(1).MyWall.X - DS.Staging(0).MyWall.X) - DS.ProjectInfo.Left) * MyscaleX)
+                        ' the midpoint between the first two walls.
+                        XaxisR = CInt(Xo + (DS.Staging(0).MyWall.X + 0.5 * (DS.Staging(1).MyWall.X - DS.Staging(0).MyWall.X) - DS.ProjectInfo.Left) * MyscaleX)
                         ' For the second wall, the margin becomes the full pixel spacing between
                         ' the walls. This pushes its ScaleX calculation past the first wall.
                         If Windex = 1 Then MyScaleXstring = (DS.Staging(1).MyWall.X - DS.Staging(0).MyWall.X) * MyscaleX
@@ -154,6 +154,7 @@ Partial Module MOD_DrawDeepEX2D
 
                 Case 1
                     'Right Side
+                    MyMaxX = DS.ProjectInfo.Right
                     LeftTextMaxLen = CInt((MyMaxX - DS.Staging(0).MyWall.X) * MyscaleX - MinimumOffset)
                     ' With several walls, the room is rebuilt from the left surface and then
                     ' narrowed by the space right of the second wall.
@@ -640,7 +641,7 @@ Partial Module MOD_DrawDeepEX2D
                                 End If
 
 
-                                MOD_WallElements.WallElement_ReturnCriticalValues(MyMin, MyMax, 2, MyN, DS.WallElements, w, False, Show_Envelopes, Show_GlobalEnvelopes, Show_CapacityM, False, P3)
+                                MOD_WallElements.WallElement_ReturnCriticalValues(MyMin, MyMax, 2, MyN, DS.WallElements, w, False, Show_Envelopes, Show_GlobalEnvelopes, Show_CapacityV, False, P3)
 
                                 If DS.UseFE Then
                                     If MyDrawMyResults(13) = True Then
@@ -827,8 +828,8 @@ Partial Module MOD_DrawDeepEX2D
                                 MyMax = CDbl((Max(DS.Staging(w).Wres.RES.HoopMax(MyN), MyMax)))
 
                                 If Show_Envelopes Then
-                                    MyMax = CDbl((DS.Staging(w).Wres.RES.Pmax / (DS.Staging(w).Wres.S)))
-                                    MyMin = CDbl((DS.Staging(w).Wres.RES.Pmin / (DS.Staging(w).Wres.S)))
+                                    MyMax = CDbl((Max(DS.Staging(w).Wres.RES.Pmax / (DS.Staging(w).Wres.S), MyMax)))
+                                    MyMin = CDbl((Min(DS.Staging(w).Wres.RES.Pmin / (DS.Staging(w).Wres.S), MyMin)))
                                     'added for hoop
                                     If MyDrawMyResults(35) = True And DS.ShapeType = 2 Then
                                         MyMax = Max(DS.Staging(w).Wres.RES.HoopMaxALL, MyMax)
@@ -1205,9 +1206,9 @@ Partial Module MOD_DrawDeepEX2D
                                 Next
                             Case 1
                                 For i = 0 To numaxis
-                                    ' Right stacking starts at Xaxis + XaxisStart. Each further
+                                    ' Right stacking starts at Xaxis + XaxisStart - Xo. Each further
                                     ' axis moves one axis length plus one gap to the right.
-                                    XaxisL = (CInt(Xaxis + XaxisStart + AxisMaxLen * i + MinimumOffset + MinimumOffset * i))
+                                    XaxisL = (CInt(Xaxis + XaxisStart - Xo + AxisMaxLen * i + MinimumOffset + MinimumOffset * i))
                                     MyG(i).CustomLocateZeroX = True
                                     MyG(i).CustomLocation.X = CInt(XaxisL + Abs(MyG(i).Xmin) * MyG(i).ScaleX)
                                     MODgraphs.DrawXAxis(g, XaxisL, Yaxis, MyG(i), MyFontTitle, MyFont)
@@ -1257,6 +1258,7 @@ Partial Module MOD_DrawDeepEX2D
 
                 End If
             End If
+            myBrush.Dispose()
         End Sub
     End Class
 
