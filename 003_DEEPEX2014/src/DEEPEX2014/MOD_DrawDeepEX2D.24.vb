@@ -119,7 +119,7 @@ Partial Module MOD_DrawDeepEX2D
                         stepn = Max(WallPixelWidth, 80)
                         ' With two walls, the right limit is the midpoint between them. For the
                         ' second wall, WallXLeft moves the left limit to the first wall.
-                        Wallx1 = CInt(Xo + (0.5 * (DS.Staging(1).MyWall.X - DS.Staging(0).MyWall.X) - DS.ProjectInfo.Left) * MyScaleX)
+                        Wallx1 = CInt(Xo + (DS.Staging(0).MyWall.X + 0.5 * (DS.Staging(1).MyWall.X - DS.Staging(0).MyWall.X) - DS.ProjectInfo.Left) * MyScaleX)
                         If Windex = 1 Then WallXLeft = (DS.Staging(1).MyWall.X - DS.Staging(0).MyWall.X) * MyScaleX
                     End If
                 Case 1
@@ -507,7 +507,7 @@ Partial Module MOD_DrawDeepEX2D
                             Next j
                         Case 1
                             For j = 0 To Ax
-                                YY = CInt((Wallx0) + XallTopLeft + stepn * j + xrightEnd + xrightEnd * j)
+                                YY = CInt((Wallx0 - Xo) + XallTopLeft + stepn * j + xrightEnd + xrightEnd * j)
                                 MyG(j).CustomLocateZeroX = True
                                 MyG(j).CustomLocation.X = CInt(YY + Abs(MyG(j).Xmin) * MyG(j).ScaleX)
                                 Call MODgraphs.DrawXAxis(g, YY, Wally1, MyG(j), MyFontTitle, MyFont)
@@ -550,6 +550,7 @@ Partial Module MOD_DrawDeepEX2D
                 End If
             End If
 
+            MyPen.Dispose()
         End Sub
 
     End Class
