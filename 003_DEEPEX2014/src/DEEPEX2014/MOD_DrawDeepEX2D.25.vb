@@ -249,7 +249,7 @@ Partial Module MOD_DrawDeepEX2D
             GS.UseMajorGridY = True
             GS.UseMajorTickX = True
             GS.UseMajorTickY = True
-            GS.UseMinorGridX = False
+            GS.UseMinorGridX = (Array.IndexOf(DRS, 4) >= 0)
             GS.UseMinorGridY = False
             GS.UseMinorTickX = False
             GS.UseMinorTickY = False
