@@ -37,12 +37,17 @@ Partial Module MOD_DrawDeepEX2D
             Dim NstartResults As Integer
             Dim AngleToLocal As Double
             Dim driverPath As New Drawing2D.GraphicsPath()
+            Dim VALS() As Double
 
             Try
                 ' VALI sets the number of stations, and RES.Xi, RES.Zi and VALJ must hold at least
                 ' as many entries. An index error lands in the empty Catch and this element gets
                 ' no diagram, though the min/max labels below are still attempted.
                 NstartResults = VALI.GetUpperBound(0)
+                ReDim VALS(NstartResults)
+                For i = 0 To NstartResults
+                    VALS(i) = VALI(i) / (Hspace)
+                Next i
                 ' This is the angle of the element measured from its last point to its first.
                 ' Adding PI / 2 gives the normal along which the diagram is offset.
                 AngleToLocal = FindAnglefromX(RES.Xi(NstartResults), RES.Zi(NstartResults), RES.Xi(0), RES.Zi(0))
@@ -85,8 +90,12 @@ Partial Module MOD_DrawDeepEX2D
             End Try
             'Show MinMax Local  : option 
             If Show_MinMax Then
-                PlotValuesLocalMaxMinSoilReinf(RES, g, MyG, SCLDraw, Xo, Yo, Offset, VALI, iR, MyUnit)
+                PlotValuesLocalMaxMinSoilReinf(RES, g, MyG, SCLDraw, Xo, Yo, Offset, VALS, iR, MyUnit)
             End If
+            MyFont.Dispose()
+            MyFillBrushBlack.Dispose()
+            MyBrush.Dispose()
+            driverPath.Dispose()
         End Sub
 
         ''' <summary>
@@ -157,6 +166,8 @@ Partial Module MOD_DrawDeepEX2D
                 'draw support
                 If MyG.ReverseY Then
                     For i = 0 To N
+                        Try
+                        AngleRadians = 0
                         If MySP(i).IsActive(MyN) Then
                             ' Types 4 and 1 skip the per-type drawing. Type 1 gets its FEM results
                             ' below, and only in FE analyses.
@@ -181,6 +192,8 @@ Partial Module MOD_DrawDeepEX2D
                                                     Case 0
                                                         AngleRadians = PI
                                                     Case 180
+                                                        AngleRadians = PI
+                                                    Case Else
                                                         AngleRadians = PI
                                                 End Select
                                             Case DeepEx.UserControls.SupportTypes.InteriorWall
@@ -313,10 +326,15 @@ Partial Module MOD_DrawDeepEX2D
                                 End With
                             End If
                         End If
+                        Catch ex As Exception
+                        End Try
                     Next
                 End If
             Catch ex As Exception
             End Try
+            MyPen.Dispose()
+            MyFillBrush.Dispose()
+            MyBrush.Dispose()
         End Sub
 
         Public Shared Sub Draw_Settlements(ByRef g As Graphics, ByVal MyN As Integer, ByRef ST As Stage, MyG As GraphSetting, ByRef SCLDraw As Double, ByVal Xo As Double, ByVal Yo As Double, ByRef MyI As ProjectInformation)
@@ -355,7 +373,7 @@ Partial Module MOD_DrawDeepEX2D
                 Next
                 Dim MaxSet As Double = MaxValuei
 
-                If MaxValuei = 0.0 Then Exit Sub
+                If MaxValuei = 0.0 Then MyPen.Dispose() : MyFont.Dispose() : MyFillBrush.Dispose() : MyBrush.Dispose() : Exit Sub
 
                 ' Positive settlement is drawn below the ground point because screen Y grows
                 ' downward. SETTL_xy needs at least as many entries as SETTL_dv.
@@ -385,6 +403,10 @@ Partial Module MOD_DrawDeepEX2D
                     End If
                 End If
             End If
+            MyPen.Dispose()
+            MyFont.Dispose()
+            MyFillBrush.Dispose()
+            MyBrush.Dispose()
         End Sub
 
         ''' <summary>
