@@ -603,6 +603,7 @@ Partial Module MOD_DrawDeepEX2D
 
 				' The new format ends here, so the old-format lines and the trailing passive
 				' mobilization line below run only when PrintInOldFormatB is set.
+				MyBrush.Dispose()
 				Exit Sub
 
 			End If
@@ -763,6 +764,8 @@ Partial Module MOD_DrawDeepEX2D
 
 			#End Region
 
+			MyBrush.Dispose()
+
 		End Sub
 
 		''' <summary>Subroutine to draw the circular stability surface for a given stage</summary>
@@ -789,6 +792,7 @@ Partial Module MOD_DrawDeepEX2D
 
 			'Draw the sliding surface
 			MyST.CircSurface.Draw_SlipSurface(g, MyST.CircSurface, MyG, Xo, Yo, MyP)
+			MyP.Dispose()
 
 		End Sub
 
@@ -843,6 +847,9 @@ Partial Module MOD_DrawDeepEX2D
 			Next
 
 			Draw_NewSinglePointGraph(g, 0, PointM, PointMValue, 1.0R, MyG, DrawResultsSettings(ResultsR_NETLINELOAD), SCLDraw, MyWW.RES.x, Xo, Yo, Show_MinMax, UnitText, FontDimensionGlobalGraph, DrawResultsSettings(ResultsR_NETLINELOAD).MyFillBrush, False, MyGS, MaxDecimal, MyFont)
+			MyPen.Dispose()
+			TextBrush.Dispose()
+			SolidBrush1.Dispose()
 
 			#End Region
 
