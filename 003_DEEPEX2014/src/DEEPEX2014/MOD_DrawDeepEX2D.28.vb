@@ -79,7 +79,9 @@ Partial Module MOD_DrawDeepEX2D
                     yb2 = Yo + (MyG.Ymax - MinMaxETop) * MyScaleY - 5.0#
                     g.DrawString(Math.Round(MaxVal, 3), MyFont, Brush1, xb2 + 5, yb2)
                 End If
+                myPath.Dispose()
             End If
+            pGSED.Dispose() : Brush1.Dispose() : BrushF.Dispose() : BrushG.Dispose()
 
         End Sub
 
@@ -147,7 +149,9 @@ Partial Module MOD_DrawDeepEX2D
                     yb2 = Yo + (MyG.Ymax - MinMaxETop) * MyScaleY - 5.0#
                     g.DrawString(Math.Round(MaxVal, 3), MyFont, Brush1, xb2 + 5, yb2)
                 End If
+                myPath.Dispose()
             End If
+            pGSED.Dispose() : Brush1.Dispose() : BrushF.Dispose() : BrushG.Dispose()
 
         End Sub
 
@@ -215,8 +219,10 @@ Partial Module MOD_DrawDeepEX2D
                     yb2 = Yo + (MyG.Ymax - MinMaxETop) * MyScaleY - 5.0#
                     g.DrawString(Math.Round(MaxVal, 3), MyFont, Brush1, xb2 + 5, yb2)
                 End If
+                myPath.Dispose()
 
             End If
+            pGSED.Dispose() : Brush1.Dispose() : BrushF.Dispose() : BrushG.Dispose()
 
         End Sub
 
@@ -266,6 +272,7 @@ Partial Module MOD_DrawDeepEX2D
                 Draw_NewSinglePointGraph(g, 0, PTTOT, MyWW.RES.EL, MyWW.S, MyG, DrawResultsSettings(28), SCLDraw, MyWW.RES.x, Xo, Yo, Show_MinMax, FL, DrawResultsSettings(28).CustomType, DrawResultsSettings(8).MyFillBrush, False, MyGS, ContinInd, MyFont)
 
             End If
+            pGSED.Dispose() : BrushF.Dispose() : BrushC.Dispose() : BrushG.Dispose()
 
         End Sub
 
@@ -360,6 +367,7 @@ Partial Module MOD_DrawDeepEX2D
                     g.DrawString(TXT, MyFont, BrushC, xb1 + 5.0#, yb1 - 7)
                 End If
             End If
+            pGSED.Dispose() : BrushF.Dispose() : BrushC.Dispose()
         End Sub
 
 
