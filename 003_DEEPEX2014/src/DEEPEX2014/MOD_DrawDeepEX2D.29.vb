@@ -115,6 +115,7 @@ Partial Public Class DrawDeepEX2D
                     Pew = New Pen(Brushes.Blue)
                     Pew.DashStyle = DashStyle.Dash
                     g.DrawPath(Pew, pthW)
+                    Pew.Dispose() : pthW.Dispose()
                 End If
             End If
 
@@ -135,7 +136,10 @@ Partial Public Class DrawDeepEX2D
                 End If
             Next
 
-            If MaxDX = 0.0# Then Return
+            If MaxDX = 0.0# Then
+                TP1.Dispose() : FNT.Dispose() : FB1.Dispose() : FB2.Dispose()
+                Return
+            End If
             ' A negative scale requests auto-scaling: the peak is drawn at 10% of the plotted
             ' height. Example: Ymax-Ymin = 20, YScale = 10 px and MaxDX = 0.05 give 0.1*200/0.05 =
             ' 400 px per unit, so the peak sits 20 px off the ground line.
@@ -172,6 +176,7 @@ Partial Public Class DrawDeepEX2D
 
             g.FillPath(BrshEL, Pth)
             g.DrawPath(Pens.Black, Pth)
+            BrshEL.Dispose() : Pth.Dispose()
             If Show_MinMax Then
                 If System.Math.Abs(MaxDX) > 0.0# Then
                     Dim T As String = MyI.UnitD
@@ -184,6 +189,7 @@ Partial Public Class DrawDeepEX2D
             End If
 
         End If
+        TP1.Dispose() : FNT.Dispose() : FB1.Dispose() : FB2.Dispose()
     End Sub
 
 
@@ -223,7 +229,10 @@ Partial Public Class DrawDeepEX2D
             Next
 
             ' If no displacement is positive, nothing is drawn, even when negative values exist.
-            If MaxDX = 0.0# Then Return
+            If MaxDX = 0.0# Then
+                TP1.Dispose() : FNT.Dispose() : FB1.Dispose() : FB2.Dispose()
+                Return
+            End If
             ' This is the same 10%-of-height auto-scale as for settlements, based on the positive
             ' peak only.
             If SCLDraw < 0.0# Then SCLDraw = 0.1 * (MyG.Ymax - MyG.Ymin) * YScale / MaxDX
@@ -254,6 +263,7 @@ Partial Public Class DrawDeepEX2D
 
             g.FillPath(BrshEL, Pth)
             g.DrawPath(Pens.Black, Pth)
+            BrshEL.Dispose() : Pth.Dispose()
 
             If Show_MinMax Then
                 If System.Math.Abs(MaxDX) > 0.0# Then
@@ -284,6 +294,7 @@ Partial Public Class DrawDeepEX2D
             End If
 
         End If
+        TP1.Dispose() : FNT.Dispose() : FB1.Dispose() : FB2.Dispose()
     End Sub
 
 
