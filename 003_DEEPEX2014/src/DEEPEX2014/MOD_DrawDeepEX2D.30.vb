@@ -358,7 +358,7 @@ Partial Module MOD_DrawDeepEX2D
                                     DS.Staging(j).Water.DetectPathL.GenerateFromGroundWaterTable(g, DS.Staging(j).S(MyN).Water, DS.Staging(j).S(MyN), MyN, MyG, MyViewInfo, DS.Staging(j).MyWall, True, myX2, DS.Staging(j).MyWall.X, Xo, Yo, DS.Staging(j).Water.DetectPathL, False, j, DS)
                                 Catch ex As Exception
                                     DS.Staging(j).Water.DetectPathL = New DetectionPath(nDES, 0, 0, 0)
-                                    DS.Staging(j).Water.DetectPathL.GenerateFromGroundWaterTable(g, DS.Staging(j).S(MyN).Water, DS.Staging(1).S(MyN), MyN, MyG, MyViewInfo, DS.Staging(j).MyWall, True, myX2, DS.Staging(j).MyWall.X, Xo, Yo, DS.Staging(j).Water.DetectPathL, False, j, DS)
+                                    DS.Staging(j).Water.DetectPathL.GenerateFromGroundWaterTable(g, DS.Staging(j).S(MyN).Water, DS.Staging(j).S(MyN), MyN, MyG, MyViewInfo, DS.Staging(j).MyWall, True, myX2, DS.Staging(j).MyWall.X, Xo, Yo, DS.Staging(j).Water.DetectPathL, False, j, DS)
                                 End Try
                             End If
                             Try
