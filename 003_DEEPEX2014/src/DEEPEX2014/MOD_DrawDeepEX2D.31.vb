@@ -583,6 +583,7 @@ Dont_Draw_Ground_Surface:
             Catch
             End Try
 
+            myPen.Dispose()
         End Sub
     End Class
 End Module
