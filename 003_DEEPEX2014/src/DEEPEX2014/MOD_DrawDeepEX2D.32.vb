@@ -124,9 +124,11 @@ Partial Module MOD_DrawDeepEX2D
                                 ' is undrained.
                                 Case 2
                                     'Both
-                                    s = "Su"
-                                    Cv = Soils(MyB.MyLayers(i).LayerIndx).Su
+                                    s = "c'= "
+                                    Cv = Soils(MyB.MyLayers(i).LayerIndx).c
                                     If Soils(MyB.MyLayers(i).LayerIndx).IsUndrained Then
+                                        s = "Su"
+                                        Cv = Soils(MyB.MyLayers(i).LayerIndx).Su
                                         FiL = 0
                                     End If
                             End Select
@@ -181,6 +183,10 @@ Partial Module MOD_DrawDeepEX2D
                 Next
 
             End If
+
+            MyDarkPen.Dispose()
+            MySolidBrush.Dispose()
+            MySolidBrushWhite.Dispose()
 
         End Sub
 
