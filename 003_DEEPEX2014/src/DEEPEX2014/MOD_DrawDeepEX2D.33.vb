@@ -179,7 +179,7 @@ Partial Module MOD_DrawDeepEX2D
                     ' TableWidth starts at 10 px and grows to the widest measured label. The φ
                     ' string counts only when property lines are shown. Single widths are rounded
                     ' into the Integer.
-                    TableWidth = Math.Max(TableWidth, g.MeasureString(Soils(MyB.MyLayers(n).LayerIndx).Name, MyFont).Width)
+                    TableWidth = Math.Max(TableWidth, g.MeasureString(Soils(MyB.MyLayers(n).LayerIndx).Name & SoilDSsuffix(n), MyFont).Width)
                     TableWidth = Math.Max(TableWidth, g.MeasureString(soilsUnitString(n), MyFontC).Width)
                     If Soils(MyB.MyLayers(n).LayerIndx).SoilType = soilTypes.Rock Then
                         If Soils(MyB.MyLayers(n).LayerIndx).RockStrengthModel >= 1 Then
@@ -198,7 +198,7 @@ Partial Module MOD_DrawDeepEX2D
                     End If
 
                     If SoilFR > 0 Then
-                        SoilHeight(n) += SoilPropertiesHeight
+                        If ShowSoilCF Then SoilHeight(n) += SoilPropertiesHeight
                         If ShowSoilCF Then TableWidth = Math.Max(TableWidth, g.MeasureString(SoilsPropertieString1(n), MyFontC).Width)
                     End If
                     SoilHeight(n) += SoilNameHeight
@@ -254,6 +254,7 @@ Partial Module MOD_DrawDeepEX2D
                                 End If
                             End If
                         End If
+                        TableWidth = Math.Max(TableWidth, g.MeasureString(SoilsStiffnessString(n), MyFontC).Width)
                     End If
                 Next
                 ' Adds 20 px of padding, 10 px each side of the centred text.
@@ -359,7 +360,7 @@ Partial Module MOD_DrawDeepEX2D
                         End If
 
                         If ShowPropertiesB Then
-                            g.DrawString(SoilsStiffnessString(n), MyFontC, MySB, CSng(CurentX - 10 + TableWidth / 2.0# - 0.5 * g.MeasureString(SoilsPropertieString1(n), MyFontC).Width), SoilHeight(n))
+                            g.DrawString(SoilsStiffnessString(n), MyFontC, MySB, CSng(CurentX - 10 + TableWidth / 2.0# - 0.5 * g.MeasureString(SoilsStiffnessString(n), MyFontC).Width), SoilHeight(n))
                             SoilHeight(n) = SoilHeight(n) + 2 * SoilPropertiesHeight
                         End If
 
@@ -394,6 +395,9 @@ Partial Module MOD_DrawDeepEX2D
 
             End If
 
+            MyPen.Dispose()
+            MySW.Dispose()
+            MySB.Dispose()
         End Sub
         ''' <summary>
         ''' Draws coloured blocks, elevation labels on the right and soil names only, whatever
@@ -481,6 +485,9 @@ Partial Module MOD_DrawDeepEX2D
                 g.DrawString(mystring, MyFont, MySB, CSng(CurentX + TableWidth / 2.0# - mystring.Length * 2.8), CSng(BY - 15))
             End If
 
+            MyPen.Dispose()
+            MySW.Dispose()
+            MySB.Dispose()
         End Sub
     End Class
 
