@@ -139,6 +139,9 @@ Partial Module MOD_DrawDeepEX2D
                 g.DrawString(mystr0, MyFont, br1, CSng(Xo + (MyBoringTableWidth - Wboring) / 2), y - Hlayer)
 
             End If
+            b1.Dispose()
+            br0.Dispose()
+            br1.Dispose()
 
         End Sub
         Public Shared Sub DrawPlanBoringsLatLong(ByRef B As List(Of Boring), ByRef g As Graphics,
@@ -448,6 +451,8 @@ Partial Module MOD_DrawDeepEX2D
 
 
             End If
+            myLeftPen.Dispose()
+            LitBrush.Dispose()
         End Sub
 
 
