@@ -153,6 +153,9 @@ Partial Module MOD_DrawDeepEX2D
                 End If
             End If
 
+            Myp.Dispose()
+            Myb.Dispose()
+
         End Sub
 
         Public Shared Sub DrawWallSurcharge(ByRef g As Graphics, ByRef MySU As MOD_StripSurcharges.Surcharge, ByVal MyStage As Integer, ByVal Xo As Integer, ByVal Yo As Integer,
@@ -272,6 +275,8 @@ Partial Module MOD_DrawDeepEX2D
 
                     Mypath.CloseFigure()
                     g.FillPath(FillB, Mypath)
+                    FillB.Dispose()
+                    Mypath.Dispose()
                 End If
                 '~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~
                 For xL = 0 To LC
@@ -305,6 +310,8 @@ Partial Module MOD_DrawDeepEX2D
                 '/////////////////////////////////////////////////////////////////////////////////////////////////
 
             End If
+            Myp.Dispose()
+            Myb.Dispose()
         End Sub
 
         Public Shared Sub DrawLineLoads(ByRef g As Graphics, ByRef MyL As List(Of MOD_LineLoads.LineLoad), ByVal MyStage As Integer,
@@ -424,6 +431,9 @@ Partial Module MOD_DrawDeepEX2D
             MODgraphs.DrawLeader(g, xW, yW, Pnrm * PP, theta, LCL, 0, CStr(Pnrm), Myp, MyFont)
             ' The mark is drawn after the leader so it covers the arrow's base point.
             MODgraphs.DrawMark(g, xW, yW, Mymark)
+
+            Myp.Dispose()
+            Myb.Dispose()
 
         End Sub
 
