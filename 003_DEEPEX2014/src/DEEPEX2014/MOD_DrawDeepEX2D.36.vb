@@ -125,9 +125,9 @@ Partial Module MOD_DrawDeepEX2D
                     ReDim Preserve Ymark(Nmark)
                     Ymark(Nmark) = MyW.Top - TempDim
 
-                    ' The support chain's x is MyW.X + myX in model units. It is then shifted left
+                    ' The support chain's x is myX in model units, as for the overall dimensions. It is then shifted left
                     ' by the width of the measured label plus 20 px.
-                    Xp1 = Xo + (MyW.X + myX - MyI.Left) * MyG.ScaleX - Xlocal
+                    Xp1 = Xo + (MyW.X + (-MyW.X + myX) - MyI.Left) * MyG.ScaleX - Xlocal
 
                     For i = 0 To Nmark - 1
                         ' The strict comparison skips zero-length segments, for example a support
@@ -235,6 +235,7 @@ Partial Module MOD_DrawDeepEX2D
                 TempS = "r= " & System.Math.Round((DS.Staging(0).S(MyN).SurfaceR(0).X + DS.Staging(0).MyWall.X) / 2 - DS.ProjectInfo.Left, 2) & DS.ProjectInfo.UnitL
                 DrawDimension(g, MaxYlocal, Yp2, Xp1, Yp2, 5, -20, TempS, Color.Red, MyFont)
             End If
+            myBrushBlack.Dispose()
 
         End Sub
 
@@ -330,6 +331,7 @@ Partial Module MOD_DrawDeepEX2D
             Catch ex As Exception
 
             End Try
+            myBrushBlack.Dispose()
 
         End Sub
 
@@ -343,6 +345,7 @@ Partial Module MOD_DrawDeepEX2D
             ' For example, myXo 50, MyWidth 400 and a text width of 100 give x 180.
             Xlocal = myXo - 20 + MyWidth / 2 - stringSize.Width / 2
             g.DrawString(TempS, MyFont, myBrushBlack, Xlocal, Ylocal)
+            myBrushBlack.Dispose()
 
         End Sub
 
@@ -395,6 +398,10 @@ Partial Module MOD_DrawDeepEX2D
             Catch ex As Exception
 
             End Try
+            myPen.Dispose()
+            MarkFont.Dispose()
+            myBrushBlack.Dispose()
+            myBrushRed.Dispose()
         End Sub
 
 
