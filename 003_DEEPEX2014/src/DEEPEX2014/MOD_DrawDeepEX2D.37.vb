@@ -39,7 +39,7 @@ Partial Module MOD_DrawDeepEX2D
             NewXmax = Math.Max(NewXmax, MinStep)
             ' The axis always spans at least one major step, even when every Su is zero or no
             ' profile has points.
-            If Not NewXmax / MinStep = Int(NewXmax / MinStep) Then NewXmax = Int(NewXmax / MinStep) + MinStep
+            If Not NewXmax / MinStep = Int(NewXmax / MinStep) Then NewXmax = (Int(NewXmax / MinStep) + 1) * MinStep
             NewXmax = NewXmax
             Dim gt As GraphSetting
             gt.Xmax = NewXmax
@@ -115,6 +115,11 @@ Partial Module MOD_DrawDeepEX2D
                 Draw_NewSingleArrayGraph(g, X, y, 1.0, gt, DrawResultsSettings(41), gt.ScaleX, oX, Xo, Yo,
                                 False, "", 0, Brushes.Black, False, gt, 2, MyFont)
             Next
+            gt.XaxisPen.Dispose()
+            gt.MajorGridPenX.Dispose()
+            gt.MajorGridPenY.Dispose()
+            gt.MinorGridPenX.Dispose()
+            gt.MinorGridPenY.Dispose()
 
 ErrorHandler:
         End Sub
@@ -276,6 +281,7 @@ ErrorHandler:
                 g.FillPath(MyB, d)
 
                 g.DrawPath(MyPEN, d)
+                d.Dispose()
                 Dim MyD As Integer = c.MyBolt.Diam * SCLXdx
                 ' Bolts under 2 px are skipped. The outline is already drawn at this point.
                 If MyD < 2 Then Exit Sub
@@ -287,7 +293,7 @@ ErrorHandler:
                             ' outer edge P(0), truncated to whole pixels.
                             x = P(0).X + (c.BoltDist - c.MyBolt.Diam * 0.5) * SCLXdx
                         Else
-                            x = P(0).X - (c.BoltDist - c.MyBolt.Diam * 0.5) * SCLXdx
+                            x = P(0).X - (c.BoltDist + c.MyBolt.Diam * 0.5) * SCLXdx
                         End If
                         ' The top bolt sits just under the top flange skin, and the bottom bolt
                         ' sits just above the bottom flange's inner face.
@@ -299,6 +305,7 @@ ErrorHandler:
 
                 End Select
             End If
+            d.Dispose()
         End Sub
         ''' <summary>
         ''' Plan view. Both types share one eight-point outline of length L, converted with ConvDX,
@@ -345,8 +352,10 @@ ErrorHandler:
                 pP(i).Y = MyY1 - y(i) * SCL
             Next
             d.AddLines(pP)
+            d.CloseFigure()
             g.FillPath(MyB, d)
             g.DrawPath(MyPEN, d)
+            d.Dispose()
 
 
         End Sub
@@ -425,6 +434,7 @@ ErrorHandler:
                     End If
                 End If
             End If
+            dshPEN.Dispose()
 
         End Sub
         ''' <summary>
