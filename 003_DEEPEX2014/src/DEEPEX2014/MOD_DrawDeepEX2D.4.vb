@@ -43,6 +43,7 @@ Partial Module MOD_DrawDeepEX2D
             ' With a negative MyN the pen stays solid black even when the base wall is inactive.
             If MyN >= 0 Then
                 If ST.BaseWallIsActive = False Then
+                    pen1.Dispose()
                     pen1 = New Pen(Color.DarkGray, 1.0F)
                     pen1.DashStyle = Drawing2D.DashStyle.Dash
                 End If
@@ -101,6 +102,11 @@ Partial Module MOD_DrawDeepEX2D
                 g.DrawPath(pen1, GraphPath)
             End If
 
+            GraphPath.Dispose()
+            BrushWcurv.Dispose()
+            BrushW.Dispose()
+            pen1.Dispose()
+
         End Sub
 #End Region
 
@@ -133,6 +139,7 @@ Partial Module MOD_DrawDeepEX2D
             ' active in this stage.
             If MyN >= 0 Then
                 If ST.AnyWallIsActive = False And ST.BaseWallIsActive = False Then
+                    pen1.Dispose()
                     pen1 = New Pen(Color.DarkGray, 1.0F)
                     pen1.DashStyle = Drawing2D.DashStyle.Dash
                 End If
@@ -168,6 +175,9 @@ Partial Module MOD_DrawDeepEX2D
             End If
 
             g.DrawRectangle(pen1, xpixelF, ypixelF, WidthFootF, lineWidthF)
+
+            BrushW.Dispose()
+            pen1.Dispose()
 
         End Sub
 
@@ -208,9 +218,9 @@ Partial Module MOD_DrawDeepEX2D
             y2 = y1
 
             g.DrawLine(Pen3, xstart, y1, xend, y2)
+            Pen3.Dispose()
 
             If ShowTextB Then
-                Dim fontBrush As Brush = New SolidBrush(Color.Black)
                 ' The label starts at the line's right end, 5 px above it, with Zcut rounded to 2
                 ' decimals and followed by the length unit.
                 g.DrawString(" Zcut= " & CStr(Math.Round(ST.Zcut, 2)) & MyI.UnitL, MyFont, Brushes.Black, xend, y2 - 5)
