@@ -351,6 +351,8 @@ Partial Public Class DrawDeepEX2D
             ' Files of the same name from earlier exports are overwritten.
             imageFilePaths.Add(MyDirectory & "bmp_0" & CStr(ist) & ".bmp")
             MyBitmap.Save(imageFilePaths(ist))
+            gr.Dispose()
+            MyBitmap.Dispose()
 
         Next
 
@@ -394,6 +396,8 @@ Partial Public Class DrawDeepEX2D
 
             imageFilePaths.Add(MyDirectory & "bmp_0" & CStr(ist) & ".bmp")
             MyBitmap.Save(imageFilePaths(ist))
+            gr.Dispose()
+            MyBitmap.Dispose()
         Next
 
         CreateAnimatedGifImageMagick(imageFilePaths, outputFilePath, 100, 5)
@@ -431,6 +435,7 @@ Partial Public Class DrawDeepEX2D
         For i As Integer = 1 To imageFilePaths.Count - 1
             Dim img As Image = Image.FromFile(imageFilePaths(i))
             img1.SaveAdd(img, eParams2)
+            img.Dispose()
         Next
 
         ' Finish by closing out the file
@@ -438,6 +443,7 @@ Partial Public Class DrawDeepEX2D
         ' This parameter-only SaveAdd finishes the multi-frame file. The output is incomplete
         ' until it runs.
         img1.SaveAdd(eParams)
+        img1.Dispose()
     End Sub
 
     Public Shared Sub CreateAnimatedGifWithDelay(imageFilePaths As List(Of String), outputFilePath As String, frameDelay As Integer)
@@ -515,6 +521,7 @@ Partial Public Class DrawDeepEX2D
                     Dim nextImageWithAlphaLevel As New ImageMagick.MagickImage(images(i + 1))
                     nextImageWithAlphaLevel.Evaluate(ImageMagick.Channels.Alpha, ImageMagick.EvaluateOperator.Multiply, alpha)
                     dissolvedImage.Composite(nextImageWithAlphaLevel, ImageMagick.CompositeOperator.Over)
+                    nextImageWithAlphaLevel.Dispose()
 
                     ' Set the delay for the dissolved image
                     dissolvedImage.AnimationDelay = CInt(frameDelay / (fadeSteps * 2))
