@@ -208,6 +208,7 @@ Partial Module MOD_DrawDeepEX2D
             ' This is called once per stage with the same settings, so the axis is redrawn in
             ' place.
             DrawYAxis(g, xZero, Yo, MyGS, MyFontLarge, MyFontSmall, MyI.RoundF)
+            MyBrush.Dispose()
         End Sub
 
         Public Shared Sub Draw_HydfractureResults2D_PullThrust(ByRef g As Graphics, ByVal MyN As Integer, ByRef RES As MOD_MicroTunnelHYDcalculator.HydFractureStageResults, ByRef MyG As GraphSetting, ByVal SCLDraw As Double, ByVal Xo As Double, ByVal Yo As Double, ByRef MyGS As GraphSetting, ByRef MyFont As Font, ByRef MyI As ProjectInformation, ByRef vOPTS As MOD_MicroTunnelHYDcalculator.HYDfractureViewResults, ByVal AdditionalYaxisOffset As Integer)
@@ -226,6 +227,7 @@ Partial Module MOD_DrawDeepEX2D
             DrawDataSeriesGR(g, 1000, 100, Xo, Yo, DrawResultsSettings(comNdx), MyGS, X, p, X.GetUpperBound(0), YAXS, DDNdx, MyFontMedium)
 
             DrawYAxis(g, xZero, Yo, MyGS, MyFontLarge, MyFontSmall, MyI.RoundF)
+            MyBrush.Dispose()
         End Sub
 
         Public Shared Sub Draw_HydfractureResults2D_Settlement(ByRef g As Graphics, ByVal MyN As Integer, ByRef RES As MOD_MicroTunnelHYDcalculator.HydFractureStageResults, ByRef MyG As GraphSetting, ByVal SCLDraw As Double, ByVal Xo As Double, ByVal Yo As Double, ByRef MyGS As GraphSetting, ByRef MyFont As Font, ByRef MyI As ProjectInformation, ByRef vOPTS As MOD_MicroTunnelHYDcalculator.HYDfractureViewResults, ByVal AdditionalYaxisOffset As Integer)
@@ -242,6 +244,7 @@ Partial Module MOD_DrawDeepEX2D
             For i = 0 To N : p(i) = RES.PT(i).SettlementDX : Next
             DrawDataSeriesGR(g, 1000, 100, Xo, Yo, DrawResultsSettings(comNdx), MyGS, X, p, X.GetUpperBound(0), YAXS, DDNdx, MyFontMedium)
             DrawYAxis(g, xZero, Yo, MyGS, MyFontLarge, MyFontSmall, MyI.RoundF)
+            MyBrush.Dispose()
         End Sub
         Public Shared Sub AdjustGraphSettingForPressuresYaxis(ByRef MyG As GraphSetting, ByRef MyInfo As ProjectInformation, ByRef Hgraph As Integer)
             Dim n As Integer
