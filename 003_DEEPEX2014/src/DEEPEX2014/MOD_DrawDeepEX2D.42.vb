@@ -144,7 +144,7 @@ Partial Module MOD_DrawDeepEX2D
                 For i = j To 0 Step -1
                     Y2 = Yo + (MyG.Ymax - RES.PT(i).PT.Y) * ScaleY + Offset * Sin(Ang) * ScaleY
                     X2 = Xo + (RES.PT(i).PT.X - MyG.Xmin) * ScaleX - Offset * Cos(Ang) * ScaleX
-                    PolygonPath.AddLine(X2, Y2, X1, Y1)
+                    PolygonPath.AddLine(X1, Y1, X2, Y2)
                     X1 = X2
                     Y1 = Y2
                 Next
@@ -198,6 +198,11 @@ Partial Module MOD_DrawDeepEX2D
             If Show_MinMax = True Then
                 PlotValuesLocalMaxMin(RES, g, MyG, SCLDraw, Xo, Yo, Offset, VALS, iR, MyUnit)
             End If
+            MyFont.Dispose()
+            PolygonBrush.Dispose()
+            MyTextBrush.Dispose()
+            PolygonPath.Dispose()
+            dashedPen.Dispose()
         End Sub
 
         Public Shared Sub PlotValuesLocalMaxMin(ByVal RES As HydFractureStageResults, ByRef g As System.Drawing.Graphics, ByRef MyG As MODgraphs.GraphSetting, ByVal SCLDraw As Double, ByVal Xo As Double, ByVal Yo As Double, ByRef Offset As Double, ByRef VALI() As Double, ByVal iR As Integer, ByRef MyUnit As String)
@@ -286,6 +291,7 @@ Partial Module MOD_DrawDeepEX2D
                 MyPen.Width = CSng(Max(RES.PT(0).Rpipe * 2 * MyG.ScaleY, 2))
                 MyPen.Color = COL
                 DrawLineBetweenNodesXZ(g, RES.PT(i - 1).PT, RES.PT(i).PT, MyG, MyPen, Xo, Yo)
+                MyPen.Dispose()
             Next
             X = Xo + (RES.PT(MaxPoint).PT.X - MyG.Xmin) * MyG.ScaleX
             ' The label is raised 15 pixels above the worst node.
@@ -312,6 +318,7 @@ Partial Module MOD_DrawDeepEX2D
                 MyPen.Width = CSng(Max(RES.PT(0).Rpipe * 2 * MyG.ScaleY, 2))
                 MyPen.Color = COL
                 DrawLineBetweenNodesXZ(g, RES.PT(i - 1).PT, RES.PT(i).PT, MyG, MyPen, Xo, Yo)
+                MyPen.Dispose()
             Next
             X = Xo + (RES.PT(MaxPoint).PT.X - MyG.Xmin) * MyG.ScaleX
             Y = Yo + (MyG.Ymax - RES.PT(MaxPoint).PT.Z) * MyG.ScaleY - 15
@@ -337,6 +344,7 @@ Partial Module MOD_DrawDeepEX2D
                 MyPen.Width = CSng(Max(RES.PT(0).Rpipe * 2 * MyG.ScaleY, 2))
                 MyPen.Color = COL
                 DrawLineBetweenNodesXZ(g, RES.PT(i - 1).PT, RES.PT(i).PT, MyG, MyPen, Xo, Yo)
+                MyPen.Dispose()
             Next
             X = Xo + (RES.PT(MaxPoint).PT.X - MyG.Xmin) * MyG.ScaleX
             Y = Yo + (MyG.Ymax - RES.PT(MaxPoint).PT.Z) * MyG.ScaleY - 15
@@ -381,6 +389,7 @@ Partial Module MOD_DrawDeepEX2D
                 MyPen.Width = CSng(Max(RES.PT(0).Rpipe * 2 * MyG.ScaleY, 2))
                 MyPen.Color = COL
                 DrawLineBetweenNodesXY(g, RES.PT(i - 1).PT, RES.PT(i).PT, MyG, MyPen, Xo, Yo)
+                MyPen.Dispose()
             Next
             Dim iMark As Integer = -1
             Dim val As Double = 0
@@ -409,6 +418,7 @@ Partial Module MOD_DrawDeepEX2D
                 MyPen.Width = CSng(Max(RES.PT(0).Rpipe * 2 * MyG.ScaleY, 2))
                 MyPen.Color = COL
                 DrawLineBetweenNodesXY(g, RES.PT(i - 1).PT, RES.PT(i).PT, MyG, MyPen, Xo, Yo)
+                MyPen.Dispose()
             Next
             Dim iMark As Integer = -1
             Dim val As Double = 0
@@ -435,6 +445,7 @@ Partial Module MOD_DrawDeepEX2D
                 MyPen.Width = CSng(Max(RES.PT(0).Rpipe * 2 * MyG.ScaleY, 2))
                 MyPen.Color = COL
                 DrawLineBetweenNodesXY(g, RES.PT(i - 1).PT, RES.PT(i).PT, MyG, MyPen, Xo, Yo)
+                MyPen.Dispose()
             Next
             Dim iMark As Integer = -1
             Dim val As Double = 0
