@@ -85,6 +85,7 @@ Partial Module MOD_DrawDeepEX2D
                         g.FillPath(nullBrush, myGP)
                     End If
                     g.DrawPath(MyPen, myGP)
+                    myGP.Dispose()
                 Next i
 
             Catch ex As Exception
@@ -94,6 +95,9 @@ Partial Module MOD_DrawDeepEX2D
             If Show_MinMaxB Then
                 PlotValuesLocalMaximaMin(XX, ZZ, g, MyG, SCLDraw, Xo, Yo, MyFillBrush, MyPen, Offset, VALI, VALJ, iR, MyUnit, OptTypeValSwitch, fixAngle)
             End If
+            MyFontSmall.Dispose()
+            nullBrush.Dispose()
+            lineBrush.Dispose()
 
         End Sub
         ''' <summary>
@@ -163,11 +167,12 @@ Partial Module MOD_DrawDeepEX2D
                             End If
                         End If
                     Next
-                    ' End labels reuse the angle left by the last pass of the loop. If the loop
-                    ' did not run, the angle is 0.
+                    ' Without a labelled peak each end label takes the angle of its end segment.
+                    ' Otherwise end labels reuse the angle left by the last pass of the loop.
                     If Not MyKNAflag Then
                         'At tunnel's left side
                         c = 0
+                        myAngeBUfferR = LabelAngleR(X, Z, c, fixangle)
                         y = Yo + (MyG.Ymax - Z(c)) * my + VALJ(c) * SCLDraw * Math.Sin(myAngeBUfferR) + Offset * Math.Sin(myAngeBUfferR) * my
                         xP = Xo + (X(c) - MyG.Xmin) * mx - VALJ(c) * SCLDraw * Math.Cos(myAngeBUfferR) - Offset * Math.Cos(myAngeBUfferR) * mx
                         If Not VALJ(c) = 0 Then
@@ -177,6 +182,7 @@ Partial Module MOD_DrawDeepEX2D
 
                         'At tunnel's right side
                         c = ArrayMax
+                        myAngeBUfferR = LabelAngleR(X, Z, c, fixangle)
                         y = Yo + (MyG.Ymax - Z(c)) * my + VALJ(c) * SCLDraw * Math.Sin(myAngeBUfferR) + Offset * Math.Sin(myAngeBUfferR) * my
                         xP = Xo + (X(c) - MyG.Xmin) * mx - VALJ(c) * SCLDraw * Math.Cos(myAngeBUfferR) - Offset * Math.Cos(myAngeBUfferR) * mx
                         If Not VALJ(c) = 0 Then
@@ -187,9 +193,9 @@ Partial Module MOD_DrawDeepEX2D
                         'At tunnel's left side
                         If Not VALI(0) = 0 Then
                             c = 0
-                            y = Yo + (MyG.Ymax - Z(c)) * my + VALJ(c) * SCLDraw * Math.Sin(myAngeBUfferR) + Offset * Math.Sin(myAngeBUfferR) * my
-                            xP = Xo + (X(c) - MyG.Xmin) * mx - VALJ(c) * SCLDraw * Math.Cos(myAngeBUfferR) - Offset * Math.Cos(myAngeBUfferR) * mx
-                            myValue = Math.Round(VALJ(c), iR) & MyUnit
+                            y = Yo + (MyG.Ymax - Z(c)) * my + VALI(c) * SCLDraw * Math.Sin(myAngeBUfferR) + Offset * Math.Sin(myAngeBUfferR) * my
+                            xP = Xo + (X(c) - MyG.Xmin) * mx - VALI(c) * SCLDraw * Math.Cos(myAngeBUfferR) - Offset * Math.Cos(myAngeBUfferR) * mx
+                            myValue = Math.Round(VALI(c), iR) & MyUnit
                             g.DrawString(myValue, MyFontSmall, Brushes.Black, xP, y)
                         End If
 
@@ -206,14 +212,15 @@ Partial Module MOD_DrawDeepEX2D
 
                     'At tunnel's left side
                     c = 0
-                    ' In this branch the angle is never set, so it stays 0. Every label shifts
-                    ' along screen x only, whatever fixangle is.
-                    y = Yo + (MyG.Ymax - Z(c)) * my + VALJ(c) * SCLDraw * Math.Sin(myAngeBUfferR) + Offset * Math.Sin(myAngeBUfferR) * my
-                    xP = Xo + (X(c) - MyG.Xmin) * mx - VALJ(c) * SCLDraw * Math.Cos(myAngeBUfferR) - Offset * Math.Cos(myAngeBUfferR) * mx
-                    myValue = Math.Round(VALJ(c), iR) & MyUnit
+                    ' In this branch each label takes the angle of the segment at its point.
+                    myAngeBUfferR = LabelAngleR(X, Z, c, fixangle)
+                    y = Yo + (MyG.Ymax - Z(c)) * my + VALI(c) * SCLDraw * Math.Sin(myAngeBUfferR) + Offset * Math.Sin(myAngeBUfferR) * my
+                    xP = Xo + (X(c) - MyG.Xmin) * mx - VALI(c) * SCLDraw * Math.Cos(myAngeBUfferR) - Offset * Math.Cos(myAngeBUfferR) * mx
+                    myValue = Math.Round(VALI(c), iR) & MyUnit
                     g.DrawString(myValue, MyFontSmall, Brushes.Black, xP, y)
 
                     For c = 1 To ArrayMax - 1
+                        myAngeBUfferR = LabelAngleR(X, Z, c, fixangle)
                         ' A point where the values meet gets no label, so only jumps between
                         ' elements are shown, each with both values.
                         If Not VALI(c) = VALJ(c) Then
@@ -231,10 +238,11 @@ Partial Module MOD_DrawDeepEX2D
 
                     'At tunnel's right side
                     c = ArrayMax
-                    ' The right end shows VALI, while the left end shows VALJ.
-                    y = Yo + (MyG.Ymax - Z(c)) * my + VALI(c) * SCLDraw * Math.Sin(myAngeBUfferR) + Offset * Math.Sin(myAngeBUfferR) * my
-                    xP = Xo + (X(c) - MyG.Xmin) * mx - VALI(c) * SCLDraw * Math.Cos(myAngeBUfferR) - Offset * Math.Cos(myAngeBUfferR) * mx
-                    myValue = Math.Round(VALI(c), iR) & MyUnit
+                    ' Each end shows the value the band is drawn from at that point.
+                    myAngeBUfferR = LabelAngleR(X, Z, c, fixangle)
+                    y = Yo + (MyG.Ymax - Z(c)) * my + VALJ(c) * SCLDraw * Math.Sin(myAngeBUfferR) + Offset * Math.Sin(myAngeBUfferR) * my
+                    xP = Xo + (X(c) - MyG.Xmin) * mx - VALJ(c) * SCLDraw * Math.Cos(myAngeBUfferR) - Offset * Math.Cos(myAngeBUfferR) * mx
+                    myValue = Math.Round(VALJ(c), iR) & MyUnit
                     g.DrawString(myValue, MyFontSmall, Brushes.Black, xP, y)
 
                 End If
@@ -244,6 +252,18 @@ Partial Module MOD_DrawDeepEX2D
 
 
         End Sub
+        ' Label angle at point c, taken from the segment that starts at c, or ends at c for the
+        ' last point.
+        Private Shared Function LabelAngleR(ByVal X() As Double, ByVal Z() As Double, ByVal c As Integer, ByVal fixangle As Integer) As Double
+            Dim myAngeBUfferR As Double
+            If fixangle = 0 Then 'make always down
+                myAngeBUfferR = -90 / 180 * Math.PI
+            ElseIf fixangle = 2 AndAlso Z.GetUpperBound(0) > 0 Then
+                Dim k As Integer = Math.Min(c, Z.GetUpperBound(0) - 1)
+                myAngeBUfferR = Mod_Math.FindAnglefromX(X(k + 1), Z(k + 1), X(k), Z(k))
+            End If
+            Return myAngeBUfferR + Math.PI / 2
+        End Function
         ''' <summary>
         ''' Draws the dashed wave surface and saturation lines of every wall stage that uses the
         ''' wave run-up method and has a non-zero run-up height.
@@ -267,6 +287,7 @@ Partial Module MOD_DrawDeepEX2D
                                     Dim myPen As New System.Drawing.Pen(System.Drawing.Color.FromArgb(TransparentLevel, System.Drawing.Color.DarkBlue), 1)
                                     myPen.DashStyle = Drawing2D.DashStyle.Dash
                                     DS.Staging(i).Wres.WaveSurfaceProfile(MyN).Draw(g, Xo, Zo, MyG, myPen)
+                                    myPen.Dispose()
                                 End If
                             End If
                         End If
@@ -279,6 +300,7 @@ Partial Module MOD_DrawDeepEX2D
                                     Dim myPen As New System.Drawing.Pen(System.Drawing.Color.FromArgb(TransparentLevel, System.Drawing.Color.DarkBlue), 1)
                                     myPen.DashStyle = Drawing2D.DashStyle.Dash
                                     DS.Staging(i).Wres.WaveSaturationLine(MyN).Draw(g, Xo, Zo, MyG, myPen)
+                                    myPen.Dispose()
                                 End If
                             End If
                         End If
