@@ -175,6 +175,8 @@ Partial Module MOD_DrawDeepEX2D
                 tyy = yv - 0.5 * g.MeasureString(txtStress, MyFont, 200).ToSize.Height
                 g.DrawString(txtStress, MyFont, Sbrush, txx, tyy)
             End If
+            MyPen.Dispose()
+            Sbrush.Dispose()
 
         End Sub
 
@@ -216,14 +218,18 @@ Partial Module MOD_DrawDeepEX2D
             Dim pCoord(3) As Drawing.Point
             Dim MyOffset As Integer = 20
 
-            ' Maps with Xmin and Ymax directly, Y growing downward, and does not consult ReverseX
-            ' or ReverseY.
-            pCoord(0).X = MyXo + (MySP1.X - MyG.Xmin) * MyG.ScaleX 'giunzione tra x e z
-            pCoord(0).Y = MyYo + (MyG.Ymax - MySP1.Z) * MyG.ScaleY
-            pCoord(3).X = MyXo + (MySP2.X - MyG.Xmin) * MyG.ScaleX 'giunzione tra x e z
-            pCoord(3).Y = MyYo + (MyG.Ymax - MySP2.Z) * MyG.ScaleY
+            ' Maps with the same origin and sign as the support drawers, following ReverseX
+            ' and ReverseY.
+            Dim Nx As Integer = If(MyG.ReverseX, -1, 1)
+            Dim Ny As Integer = If(MyG.ReverseY, -1, 1)
+            Dim Xr As Double = If(MyG.ReverseX, MyG.Xmax, MyG.Xmin)
+            Dim Yr As Double = If(MyG.ReverseY, MyG.Ymax, MyG.Ymin)
+            pCoord(0).X = MyXo + (MySP1.X - Xr) * Nx * MyG.ScaleX 'giunzione tra x e z
+            pCoord(0).Y = MyYo + (MySP1.Z - Yr) * Ny * MyG.ScaleY
+            pCoord(3).X = MyXo + (MySP2.X - Xr) * Nx * MyG.ScaleX 'giunzione tra x e z
+            pCoord(3).Y = MyYo + (MySP2.Z - Yr) * Ny * MyG.ScaleY
 
-            pCoord(1).X = pCoord(0).X + dirc * MyOffset
+            pCoord(1).X = pCoord(0).X + dirc * Nx * MyOffset
             pCoord(1).Y = pCoord(0).Y
             pCoord(2).X = pCoord(1).X
             pCoord(2).Y = pCoord(3).Y
@@ -231,6 +237,8 @@ Partial Module MOD_DrawDeepEX2D
             Dim myPath As New Drawing2D.GraphicsPath
             myPath.AddLines(pCoord)
             g.DrawPath(myPen, myPath)
+            myPath.Dispose()
+            myPen.Dispose()
 
         End Sub
 
@@ -414,6 +422,8 @@ Partial Module MOD_DrawDeepEX2D
                 tyy = yv - 0.5 * g.MeasureString(txtStress, MyFont, 200).ToSize.Height
                 g.DrawString(txtStress, MyFont, Sbrush, txx, tyy)
             End If
+            MyPen.Dispose()
+            Sbrush.Dispose()
 
         End Sub
 
@@ -489,6 +499,8 @@ Partial Module MOD_DrawDeepEX2D
                 tyy = yv - 0.5 * g.MeasureString(txtStress, MyFont, 200).ToSize.Height
                 g.DrawString(txtStress, MyFont, Sbrush, txx, tyy)
             End If
+            MyPen.Dispose()
+            Sbrush.Dispose()
 
         End Sub
 
