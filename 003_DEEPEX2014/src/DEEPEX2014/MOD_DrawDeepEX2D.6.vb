@@ -192,8 +192,8 @@ Partial Module MOD_DrawDeepEX2D
                         UdopoX = Math.Max(MySP.LuV, 1) * MyScaleX
                         UdopoH = Math.Max(MySP.LuH, 1) * MyScaleX
                     Else
-                        UdopoX = -MySP.LuV * MyScaleX
-                        UdopoH = -MySP.LuH * MyScaleX
+                        UdopoX = -Math.Max(MySP.LuV, 1) * MyScaleX
+                        UdopoH = -Math.Max(MySP.LuH, 1) * MyScaleX
                     End If
 
                     Dim Yh1Z, Yh2Z, Yh3Z, Yh4Z, Yh5Z As Single
@@ -206,12 +206,12 @@ Partial Module MOD_DrawDeepEX2D
                     Yh5Z = CSng(YhZ + WidthStrut / 2)
                     Dim Yh6Z As Single = Yh5Z + 6
                     ' The loop reuses ii, so the axis sign is lost from this point on. The step is
-                    ' at least 1 px.
-                    For ii = C1 To C2 Step CInt(Math.Max(UdopoX, 1))
+                    ' at least 1 px, taken toward C2.
+                    For ii = C1 To C2 Step CInt(If(UdopoX > 0, Math.Max(UdopoX, 1), Math.Min(UdopoX, -1)))
                         g.DrawEllipse(MyPen, CSng(ii - 3), Yh5Z, 6, 6)
                         g.DrawLine(MyPen, CSng(ii - 5), Yh6Z, CSng(ii + 5), Yh6Z)
                     Next
-                    For ii = C1 To C2 Step CInt(Math.Max(UdopoH, 1))
+                    For ii = C1 To C2 Step CInt(If(UdopoH > 0, Math.Max(UdopoH, 1), Math.Min(UdopoH, -1)))
                         g.DrawEllipse(MyPen, CInt(ii - 2), CInt(YhZ - 2), 4, 4)
                     Next
 
@@ -258,6 +258,8 @@ Partial Module MOD_DrawDeepEX2D
                 posY1 = CSng((YhZ + YhZ2) / 2 - WidthStrut / 2 - 2 - g.MeasureString(s, MyFont, 150).ToSize.Height)
                 g.DrawString(s, MyFont, MyColor, posI1, posY1)
             End If
+            MyPen.Dispose()
+            MyColor.Dispose()
         End Sub
         ''' <summary>
         ''' Timber variant with the same geometry and labels as the steel one. Its width comes from
@@ -392,8 +394,8 @@ Partial Module MOD_DrawDeepEX2D
                         UdopoX = Math.Max(MySP.LuV, 1) * MyScaleX
                         UdopoH = Math.Max(MySP.LuH, 1) * MyScaleX
                     Else
-                        UdopoX = -MySP.LuV * MyScaleX
-                        UdopoH = -MySP.LuH * MyScaleX
+                        UdopoX = -Math.Max(MySP.LuV, 1) * MyScaleX
+                        UdopoH = -Math.Max(MySP.LuH, 1) * MyScaleX
                     End If
 
                     Dim Yh1Z, Yh2Z, Yh3Z, Yh4Z, Yh5Z As Single
@@ -403,11 +405,11 @@ Partial Module MOD_DrawDeepEX2D
                     Yh4Z = CSng(YhZ + 6)
                     Yh5Z = CSng(YhZ + WidthStrut / 2)
                     Dim Yh6Z As Single = Yh5Z + 6
-                    For ii = C1 To C2 Step CInt(Math.Max(UdopoX, 1))
+                    For ii = C1 To C2 Step CInt(If(UdopoX > 0, Math.Max(UdopoX, 1), Math.Min(UdopoX, -1)))
                         g.DrawEllipse(MyPen, CSng(ii - 3), Yh5Z, 6, 6)
                         g.DrawLine(MyPen, CSng(ii - 5), Yh6Z, CSng(ii + 5), Yh6Z)
                     Next
-                    For ii = C1 To C2 Step CInt(Math.Max(UdopoH, 1))
+                    For ii = C1 To C2 Step CInt(If(UdopoH > 0, Math.Max(UdopoH, 1), Math.Min(UdopoH, -1)))
                         g.DrawEllipse(MyPen, CInt(ii - 2), CInt(YhZ - 2), 4, 4)
                     Next
 
@@ -445,6 +447,8 @@ Partial Module MOD_DrawDeepEX2D
                 posY1 = CSng((YhZ + YhZ2) / 2 - WidthStrut / 2 - 2 - g.MeasureString(s, MyFont, 150).ToSize.Height)
                 g.DrawString(s, MyFont, MyColor, posI1, posY1)
             End If
+            MyPen.Dispose()
+            MyColor.Dispose()
         End Sub
         ''' <summary>
         '''  Disegna un diaframma
@@ -539,8 +543,8 @@ Partial Module MOD_DrawDeepEX2D
                     MyCol.Color = SupportStressColor(MySP, MyStage, 1 _
                                                     , ResultOptionB)
                 End If
-                g.FillRectangle(MyCol, C1, C11, C2 - C1, Lthick)
-                g.DrawRectangle(MyPen, C1, C11, C2 - C1, Lthick)
+                g.FillRectangle(MyCol, Math.Min(C1, C2), C11, Math.Abs(C2 - C1), Lthick)
+                g.DrawRectangle(MyPen, Math.Min(C1, C2), C11, Math.Abs(C2 - C1), Lthick)
             End If
             ' A temporary uniform line surcharge of wL is built over the slab and drawn in dark
             ' green by the normal surcharge routine.
@@ -629,7 +633,7 @@ Partial Module MOD_DrawDeepEX2D
                     If C2 > C1 Then
                         UdopoX = Math.Max(MySP.LuV, 1) * MyScaleX
                     Else
-                        UdopoX = -MySP.LuV * MyScaleX
+                        UdopoX = -Math.Max(MySP.LuV, 1) * MyScaleX
                     End If
 
 
@@ -641,7 +645,7 @@ Partial Module MOD_DrawDeepEX2D
                     Yh5 = CSng(C11 + Lthick)
                     Dim Yh6 As Single = Yh5 + 6
 
-                    For ii = C1 To C2 Step CInt(Math.Max(UdopoX, 1))
+                    For ii = C1 To C2 Step CInt(If(UdopoX > 0, Math.Max(UdopoX, 1), Math.Min(UdopoX, -1)))
                         g.DrawEllipse(MyPen, CSng(ii - 3), Yh5, 6, 6)
                         g.DrawLine(MyPen, CSng(ii - 5), Yh6, CSng(ii + 5), Yh6)
                     Next
@@ -678,6 +682,9 @@ Partial Module MOD_DrawDeepEX2D
                 MyCol.Color = Color.Black
                 g.DrawString(s, MyFont, MyCol, posI1, posY1)
             End If
+            grPath.Dispose()
+            MyPen.Dispose()
+            MyCol.Dispose()
         End Sub
     End Class
 
