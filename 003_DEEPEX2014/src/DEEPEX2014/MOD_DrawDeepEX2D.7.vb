@@ -82,14 +82,14 @@ Partial Module MOD_DrawDeepEX2D
                     ' = 8 give 6. If Xq1 + Xq2 is zero, the division yields Infinity or NaN rather
                     ' than an exception, and the search below then matches no interval.
                     xm = Xq1 / (Xq1 + Xq2) * SP.Lfree
-                    xm = SP.X + xm * Math.Cos(-SP.Angle * Math.PI / 180)
+                    xm = SP.X - xm * Math.Cos(SP.Angle * Math.PI / 180)
                     For I = 0 To IE - 1
                         ' When xm lies inside a station interval, the upper station is moved onto
                         ' xm and takes the support's peak moment, so the polyline passes through
                         ' the peak. At most one station moves.
-                        If xm > a(I) And xm <= a(I + 1) Then
+                        If (xm > a(I) And xm <= a(I + 1)) Or (xm < a(I) And xm >= a(I + 1)) Then
                             a(I + 1) = xm
-                            F(I + 1) = SP.M(MyN)
+                            F(I + 1) = WH
                             Exit For
                         End If
                     Next
@@ -98,6 +98,7 @@ Partial Module MOD_DrawDeepEX2D
                 End If
             Else
                 ' Supports with a custom unbraced length draw nothing here.
+                brushfaceR.Dispose() : brushfaceC.Dispose() : MyPenN.Dispose() : MyPenV.Dispose()
                 Exit Sub
             End If
             Dim Zxs As Double
@@ -182,6 +183,7 @@ Partial Module MOD_DrawDeepEX2D
                     End Try
                 End If
             End If
+            brushfaceR.Dispose() : brushfaceC.Dispose() : MyPenN.Dispose() : MyPenV.Dispose()
         End Sub
         Public Shared Sub DrawsupportMNQFEM(ByRef g As Graphics, ByRef S As ConcreteSection, ByRef SP As Support, ByRef MyN As Integer,
                               ByVal Xo As Integer, ByVal Yo As Integer, ByRef MyG As GraphSetting, MyI As ProjectInformation, SCLLOAD As Double, ByRef ShowTransparentB As Boolean, ByRef TranLevel As Integer, ByRef ShowStressCheckB As Boolean,
@@ -457,7 +459,9 @@ Partial Module MOD_DrawDeepEX2D
                     brushface.Color = Color.FromArgb(TranLevel, brushface.Color.R, brushface.Color.G, brushface.Color.B)
                 End If
                 g.DrawString(Mc, MyF, brushface, NpX, NpY)
+                MyF.Dispose()
             End If
+            Ncd.Dispose() : MyPen.Dispose() : brushface.Dispose()
 
         End Sub
 
