@@ -124,6 +124,7 @@ Namespace DEEPEX2014
                         ' IsSingle tells the inner-line code below to use the vertical offsets of
                         ' this branch.
                         xdummy = Xtip
+                        p = xx
                         IsSingle = True
                     End If
 
@@ -275,6 +276,9 @@ Namespace DEEPEX2014
 
                 End Try
 
+                cappath.Dispose()
+                MyBrush.Dispose()
+                MyPen.Dispose()
 
             End Sub
 
@@ -564,6 +568,7 @@ L0:
 
                     g.DrawString(str, MyFont, MyBrush, xx, yy)
                 End If
+                MyBrush.Dispose()
             End Sub
 
             ''' <summary>
