@@ -83,7 +83,6 @@ Partial Module MOD_DrawDeepEX2D
             Dim VarT As String
             Dim RowCount As Integer = 12
             Dim ColumnCount As Integer
-            Dim MyB As New SolidBrush(Color.Black)
 
 
             ' With ReportPerUlB set, moment, shear and capacity values are divided by MyWW.S and
@@ -130,10 +129,8 @@ Partial Module MOD_DrawDeepEX2D
                 End Select
             Next p
             ' Rows 1 and 2 hold node and elevation, and data starts at row 3, so i data rows end
-            ' at row i+2. The cap of 14 leaves room for at most 12 data rows (3 to 14). For
-            ' example, Lat_pressure plus Deflection gives i=3 and rows 0 to 6.
+            ' at row i+2. For example, Lat_pressure plus Deflection gives i=3 and rows 0 to 6.
             RowCount = i + 3
-            RowCount = Math.Min(RowCount, 14)
 
             ' Columns 0 and 1 hold descriptors and node j goes in column j+2. For example, Nd=10
             ' gives columns 0 to 12, with nodes 0 to 10 in columns 2 to 12.
