@@ -29,7 +29,7 @@ Public Class DrawFEMsupportResults
         If MyDrawResults(10) = True And SCLDx <> 0 Then  'Box
             ' Hspace 1 leaves dx undivided. dx is passed as both VALI and VALJ, so no node shows a
             ' step.
-            Draw_Along_PointsOverSpacing(RES, g, MyG, SCLDx, Xo, Yo, MOD_DrawDeepEX2D.DrawResultsSettings(10).MyFillBrush, MOD_DrawDeepEX2D.DrawResultsSettings(10).MyPen, 0, RES.dx, RES.dx, MyI.RoundM, MyI.UnitD, True, 1, True)
+            Draw_Along_PointsOverSpacing(RES, g, MyG, SCLDx, Xo, Yo, MOD_DrawDeepEX2D.DrawResultsSettings(10).MyFillBrush, MOD_DrawDeepEX2D.DrawResultsSettings(10).MyPen, 0, RES.dx, RES.dx, MyI.RoundDX, MyI.UnitD, True, 1, True)
 
         End If
 
