@@ -215,7 +215,7 @@ Module MOD_DrawGeotests
             Dim gtSampleNumber As Integer = -1
             ' The 50-pixel name box ends exactly at the plot origin Xo.
             Dim XpointoText As Integer = Xo - 50
-            For Each nTest In gt
+            For Each nTest In If(gt, New List(Of GeotechTest))
                 MyYo = MyYo + 20
                 gtSampleNumber += 1
                 MODgraphs.DrawRectTextBox(g, nTest.name, MyFontMedium, Brushes.Black, Pens.Black, GraphSet, XpointoText, MyYo, 50, 20)
@@ -818,8 +818,8 @@ Module MOD_DrawGeotests
                                                MydivX, MydivY, True, GeneralInfo.UnitSystem)
             DrawTriaxialTestGraph(gr, TsG, TL, _
                                        XaxisType, YaxisType, _
-                                       MyXo, MyYo, mywidth, MyHeight, MyFontMedium, MyFontSmall, _
-                                       DS, 0, 0, sl)
+                                       MyXo, MyYo, mywidth, MyHeight, MyFontTitle, MyFont, _
+                                       DS, Xsp, Ysp, sl)
         End Sub
 
         Public Shared Sub DrawTriaxialTestGraph(ByRef target As Graphics, ByRef MyG As MODgraphs.GraphSetting, _
@@ -1150,6 +1150,7 @@ Module MOD_DrawGeotests
                             Yo_real = MyG.Ymax
                         End If
 
+                        myPen1.Dispose()
                         myPen1 = MyD1.MyPen
                         'find radius
                         Dim xa As Integer
@@ -1185,6 +1186,9 @@ Module MOD_DrawGeotests
 
                 End If
             End If
+            If myPen1 IsNot MyD1.MyPen Then myPen1.Dispose()
+            myfillcolor.Dispose()
+            font_used.Dispose()
 
         End Sub
 
@@ -1231,6 +1235,9 @@ Module MOD_DrawGeotests
                 & CStr(Math.Round(SA.FR * 180 / Math.PI, 1)) _
                                          & " deg."
             g.DrawString(Describe, Curve_Font, myfillcolor, finalx, finalY)
+            myPen1.Dispose()
+            myfillcolor.Dispose()
+            Curve_Font.Dispose()
 
 
         End Sub
@@ -1314,7 +1321,7 @@ Module MOD_DrawGeotests
             If Not boolFound Then Exit Sub
             xlimit = Math.Max(xlimit, MyG.Xmin)
             ylimit = a * Math.Log(b + xlimit) + c
-            If ylimit <= MyG.Ymax Or ylimit >= MyG.Ymin Then
+            If ylimit <= MyG.Ymax And ylimit >= MyG.Ymin Then
                 ip = ip + 1
                 ReDim Preserve xpoint(ip)
                 ReDim Preserve ypoint(ip)
@@ -1732,7 +1739,7 @@ Module MOD_DrawGeotests
             If Not boolFound Then Exit Sub
             xlimit = Math.Max(xlimit, gr.GraphControl.GraphPane.XAxis.Scale.Min)
             ylimit = a * Math.Log(b + xlimit) + c
-            If ylimit <= gr.GraphControl.GraphPane.YAxis.Scale.Max Or ylimit >= gr.GraphControl.GraphPane.YAxis.Scale.Min Then
+            If ylimit <= gr.GraphControl.GraphPane.YAxis.Scale.Max And ylimit >= gr.GraphControl.GraphPane.YAxis.Scale.Min Then
                 ip = ip + 1
                 ReDim Preserve xpoint(ip)
                 ReDim Preserve ypoint(ip)
