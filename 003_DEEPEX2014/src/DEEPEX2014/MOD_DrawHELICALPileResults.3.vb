@@ -120,7 +120,7 @@ Partial Module MOD_DrawHelicalPileResults
                 Dim MaxFlow As Double
 
                 If MyDrawResults(0) Then
-                    XSIDEX = -XSIDEX
+                    If Not MyDrawResults(51) Then XSIDEX = -XSIDEX
                 Else
                     SetMaxMinWaveAndFlowPressures(MyDrawResults(51),
                                                   MyDrawResults(52),
@@ -138,7 +138,7 @@ Partial Module MOD_DrawHelicalPileResults
                     AdjustXaxisLimsForGraphSetting(MinFlow, MaxFlow, MyGR, AxType, 0)
                 End If
 
-                Draw_Pile_LateralFlowLoads(g, MyN, RES.StressPoints(MyN), MyG, XSIDEX, MyXo, MyYo, DrawResultsSettings(51).MyFillBrush, Xx, OptAxisType)
+                Draw_Pile_LateralFlowLoads(g, MyN, RES.StressPoints(MyN), MyG, XSIDEX, MyXo, MyYo, DrawResultsSettings(52).MyFillBrush, Xx, OptAxisType)
 
                 Xx = Xx + -Math.Abs(MinmMax) * XSIDEX / MyG.ScaleX + Xadd
                 Xadd = 20 / MyG.ScaleX
@@ -213,6 +213,7 @@ Partial Module MOD_DrawHelicalPileResults
                 Xx = Xx + -IsFirstResult * Math.Abs(ShearMax) * Xshear / MyG.ScaleX + Xadd
                 Draw_Pile_Shears(g, MyN, RES.StressPoints(MyN), MyG, Xshear, MyXo, MyYo, DrawResultsSettings(9).MyFillBrush, Xx, OptAxisType)
                 Xx = Xx + ShearMin * Xshear / MyG.ScaleX
+                IsFirstResult = 1
                 Xadd = 20 / MyG.ScaleX
 
             End If
@@ -322,6 +323,7 @@ Partial Module MOD_DrawHelicalPileResults
                 Xx = Xx + -IsFirstResult * Math.Abs(AxialMax) * Xaxial / MyG.ScaleX + Xadd
 
                 Draw_Pile_AxialLoadDistribution(g, MyN, RES.StressPoints(MyN), MyG, Xaxial, MyXo, MyYo, DrawResultsSettings(42).MyFillBrush, Xx, MyDrawResults(37))
+                Xx = Xx + AxialMin * Xaxial / MyG.ScaleX
 
                 Xadd = 20 / MyG.ScaleX
                 IsFirstResult = 1
@@ -445,8 +447,12 @@ Partial Module MOD_DrawHelicalPileResults
 
                 Case 0 ' DISPLACEMENTS
 
-                    ' The limits come from DX regardless of OptAxisType.
-                    ReturnMaxMinDX(StageCur, MinmMax, MaxmMin, RES.StressPoints(StageCur))
+                    ' The limits follow OptAxisType, as the drawn component does.
+                    Select Case OptAxisType
+                        Case 0 : ReturnMaxMinDX(StageCur, MinmMax, MaxmMin, RES.StressPoints(StageCur))
+                        Case 1 : ReturnMaxMinDY(StageCur, MinmMax, MaxmMin, RES.StressPoints(StageCur))
+                        Case 2 : ReturnMaxMinComb(StageCur, MinmMax, MaxmMin, RES.StressPoints(StageCur))
+                    End Select
 
                     If MaxmMin - MinmMax <> 0 Then
                         Xshear = -myGRAPHwidth / (MaxmMin - MinmMax)
@@ -513,10 +519,6 @@ Partial Module MOD_DrawHelicalPileResults
                 Else
                     MySP.MyPile.drawdimensionsNH(g, MOD_3D_Project.Project3D.NonHelicalSections, StageCur, MyXo, MyYo, MyG, MyI, ShowTransparentB, TransP, ShowStressCheckB, ResultOptionB, MyFont)
                 End If
-
-                MySP.MyPile.DrawDimensions(g, MOD_3D_Project.Project3D.HelicalAnchors(MySP.MyPile.Index),
-                                           StageCur, MyXo, MyYo, MyG, MyI,
-                                           ShowTransparentB, TransP, ShowStressCheckB, ResultOptionB, MyFont)
             End If
 
         End Sub
