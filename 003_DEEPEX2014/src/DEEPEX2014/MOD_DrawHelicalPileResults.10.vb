@@ -112,6 +112,7 @@ Partial Module MOD_DrawHelicalPileResults
                 Dim MyPen1 = New Pen(Color.DarkCyan)
                 MyPen1.DashStyle = Drawing2D.DashStyle.Dash
                 DrawLeaderFrom(g, X_, Y_, 30, MyRadian, 10, 0, Math.Round(0) & "x-x", MyPen1, MyFontMedium, 0)
+                MyPen1.Dispose()
             End If
 
         End Sub
@@ -229,6 +230,10 @@ L0:
             Catch ex As Exception
 
             End Try
+            gPath.Dispose()
+            MyBrush.Dispose()
+            MyBrush1.Dispose()
+            MyFont.Dispose()
 
 
             If Show_MinMaxB Then
