@@ -145,7 +145,7 @@ Partial Module MOD_DrawHelicalPileResults
                     DminD = DminW
                     AdjustXaxisLimsForGraphSetting(DminW, DmaxW, MyGR, AxType, 0)
                 End If
-                Draw_Pile_LateralFlowLoads(g, MyN, RES.StressPoints(MyN), MyG, FAC, MyXo, MyYo, DrawResultsSettings(ResultsNames.Lateral_Wave_Load).MyFillBrush, OffsetY, OptAxisType)
+                Draw_Pile_LateralFlowLoads(g, MyN, RES.StressPoints(MyN), MyG, FAC, MyXo, MyYo, DrawResultsSettings(ResultsNames.Lateral_Flow_Load).MyFillBrush, OffsetY, OptAxisType)
                 OffsetY += -Math.Abs(DminD) * FAC / MyG.ScaleX + deltaT
                 deltaT = 20 / MyG.ScaleX
                 MySoilFac = 1
@@ -188,6 +188,7 @@ Partial Module MOD_DrawHelicalPileResults
                 Draw_Pile_Shears(g, MyN, RES.StressPoints(MyN), MyG, FAC2, MyXo, MyYo, DrawResultsSettings(ResultsNames.Lateral_Shear_Force).MyFillBrush, OffsetY, OptAxisType)
                 OffsetY += (DminV * FAC2 / MyG.ScaleX)
                 deltaT = 20 / MyG.ScaleX
+                MySoilFac = 1
             End If
 
             If MyDrawResults(ResultsNames.Pile_Deflection_X) Then
