@@ -75,9 +75,9 @@ Partial Module MOD_DrawHelicalPileResults
                 Dim xTip As Double
                 ReturnMaxMinMoment(MyN, xTip, yTip, RES.StressPoints(MyN), MOD_DrawDeepEX2D.Show_CapacityM, OptAxisType)
                 If (yTip - xTip <> 0) Then
-                    SCLM = Width1 / (yTip - xTip)
+                    SCLM = -Width1 / (yTip - xTip)
                 Else
-                    SCLM = 1
+                    SCLM = -1
                 End If
                 If MyDrawResults(0) = True Then
                     ' With the net pressure graph also shown, the moment graph first moves right
@@ -134,6 +134,7 @@ Partial Module MOD_DrawHelicalPileResults
                 '/// INCREMENT OFFSET SO GRAPHS DON'T OVERLAP 
                 offsetQ += (xTip * SCL) / MyG.ScaleX
                 OffsetV = (20 / MyG.ScaleX)
+                InXo = 1
             End If
 
 
@@ -200,6 +201,7 @@ Partial Module MOD_DrawHelicalPileResults
                 Draw_Pile_AxialLoadDistribution(g, MyN, RES.StressPoints(MyN), MyG, SCLp, MyXo, MyYo, MOD_DrawDeepEX2D.DrawResultsSettings(42).MyFillBrush, offsetQ, MyDrawResults(37))
 
                 '/// INCREMENT OFFSET SO GRAPHS DON'T OVERLAP 
+                offsetQ += (xTip * SCLp) / MyG.ScaleX
                 OffsetV = (20 / MyG.ScaleX)
                 InXo = 1
 
@@ -450,6 +452,7 @@ Partial Module MOD_DrawHelicalPileResults
 
 
 L0:
+            If ZO Is Nothing Then Exit Sub
             Dim ZLine(1) As Double
             Dim PLine(1) As Double
             ZLine(0) = HP.Z
