@@ -128,7 +128,7 @@ Partial Module MOD_DrawHelicalPileResults
                     ' The cap is compared as a resultant magnitude. For example, McapYY = 3 and
                     ' McapXX = 4 give Sqrt(9 + 16) = 5.
                     MyMmax = Math.Max(MyMmax, Math.Sqrt(S.PYpileRES(AppCount).McapYY ^ 2 + S.PYpileRES(AppCount).McapXX ^ 2))
-                    MyMmin = Math.Min(MyMmin, MyMmax)
+                    MyMmin = Math.Min(MyMmin, -Math.Sqrt(S.PYpileRES(AppCount).McapYY ^ 2 + S.PYpileRES(AppCount).McapXX ^ 2))
 
 
                 Next
@@ -626,6 +626,7 @@ L0:
             Call Draw_Along_Points(g, W, MyG, SCLDraw, Xo, Yo, MyFillBrush, CapColor, Offset, M_TOP, M_BOT, MyI.RoundM, MyI.UnitM, False, True)
 
 L0:
+            If CapColor IsNot Nothing Then CapColor.Dispose()
 
         End Sub
 
