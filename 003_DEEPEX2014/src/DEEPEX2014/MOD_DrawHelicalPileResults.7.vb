@@ -373,6 +373,10 @@ err_:
 
             End Try
             If Show_MinMaxB Then PlotValuesLocalMaximaMin(g, W, MyG, SCLDraw, Xo, Yo, MyFillBrush, MyPen, Offset, VALI, VALJ, iR, MyUnit, OptTypeValSwitch)
+            MyFont.Dispose()
+            MyBrush.Dispose()
+            MyBrush1.Dispose()
+            path.Dispose()
 
         End Sub
 
@@ -433,6 +437,10 @@ err_:
 
             End Try
             If Show_MinMaxB Then PlotValuesLocalMaximaMin_Perp(g, W, MyG, SCLDraw, Xo, Yo, MyFillBrush, MyPen, Offset, VALI, VALJ, iR, MyUnit, OptTypeValSwitch)
+            MyFont.Dispose()
+            MyBrush.Dispose()
+            MyBrush1.Dispose()
+            path.Dispose()
 
         End Sub
 
