@@ -116,6 +116,11 @@ Partial Module MOD_DrawHelicalPileResults
             End Try
 
 
+            MyPath.Dispose()
+            SB2.Dispose()
+            SB.Dispose()
+            MyValFont.Dispose()
+
             If Show_MinMaxB Then Call PlotValuesLocalMaximaMin(g, W, MyG, SCLDraw, Xo, Yo, MyFillBrush, MyPen, Offset, VALI, VALJ, iR, MyUnit, OptTypeValSwitch)
         End Sub
 
@@ -554,6 +559,7 @@ L0:
 
                 End If
             Next
+            Fpen.Dispose()
         End Sub
 
 
