@@ -34,6 +34,7 @@ Partial Public Class DrawHelicalPileResults
                 DrawLeaderTo(g, ScreenX, ScreenY, MyLoad, MyBeta, 10, 0, myText, MyPenA, MyFontSmall, 0)
             End If
         Next
+        MyPenA.Dispose()
     End Sub
     ''' <summary>
     ''' Colours each shaft segment by its axial stress ratio in a section view and can label the
@@ -129,8 +130,12 @@ Partial Public Class DrawHelicalPileResults
                 g.DrawString(Math.Round(MaxD, 3), MyFont, BR, p3, p4)
 
             End If
+            GrPath.Dispose()
 
         End If
+        BR.Dispose()
+        Bruson.Dispose()
+        Mybrush.Dispose()
     End Sub
     ''' <summary>
     ''' Same drawing as Draw_StressRatioOnPile, driven by the shear ratio StressCheckV.
@@ -210,8 +215,12 @@ Partial Public Class DrawHelicalPileResults
                 g.DrawString(Math.Round(MaxD, 3), MyFont, BR, p3, p4)
 
             End If
+            GrPath.Dispose()
 
         End If
+        BR.Dispose()
+        Bruson.Dispose()
+        Mybrush.Dispose()
     End Sub
 
 
@@ -387,6 +396,7 @@ Partial Public Class DrawHelicalPileResults
             Dim pen As Pen = New Pen(Color.DarkCyan)
             pen.DashStyle = Drawing2D.DashStyle.Dash
             DrawLeaderFrom(g, Xp1, Yp1, 30, Alpha, 10, 0, Math.Round(F.MyPile.MyPile.AnglePlan) & "x-x", pen, MyFontMedium, 0)
+            pen.Dispose()
         End If
 
     End Sub
