@@ -210,6 +210,7 @@ Partial Module MOD_DrawHelicalPileResults
 
                 Y1radius += Vmin * SCLSHEAR1 / MyG.ScaleX
                 pressoffDIST = 20 / MyG.ScaleX
+                FIRST_GRAPH = 1
             End If
 
             ''///////////////////// 4 Lateral Displacements '' 
@@ -398,27 +399,27 @@ Partial Module MOD_DrawHelicalPileResults
                             MyGR.Add(G0)
                         Case 8
                             Dim G1 As New GraphSetting
-                            Dim A1 As Integer = 0
+                            Dim A1 As Integer = 1
                             SetGraphSettingXscaleForAllFootings(MyN, F, 1, G1, MyDrawResults, False, OptAxisType)
                             AxType.Add(A1)
                             MyGR.Add(G1)
                         Case 9
                             Dim G2 As New GraphSetting
-                            Dim A2 As Integer = 0
+                            Dim A2 As Integer = 2
                             SetGraphSettingXscaleForAllFootings(MyN, F, 2, G2, MyDrawResults, False, OptAxisType)
                             AxType.Add(A2)
                             MyGR.Add(G2)
-                        ' Result flag 10 takes its limits from case 4, and flag 42 from case 3.
+                        ' Result flag 10 takes its limits from case 3, and flag 42 from case 4.
                         Case 10
                             Dim G4 As New GraphSetting
-                            Dim A4 As Integer = 0
-                            SetGraphSettingXscaleForAllFootings(MyN, F, 4, G4, MyDrawResults, False, OptAxisType)
+                            Dim A4 As Integer = 4
+                            SetGraphSettingXscaleForAllFootings(MyN, F, 3, G4, MyDrawResults, False, OptAxisType)
                             AxType.Add(A4)
                             MyGR.Add(G4)
                         Case 42
                             Dim G3 As New GraphSetting
-                            Dim A3 As Integer = 0
-                            SetGraphSettingXscaleForAllFootings(MyN, F, 3, G3, MyDrawResults, False, OptAxisType)
+                            Dim A3 As Integer = 3
+                            SetGraphSettingXscaleForAllFootings(MyN, F, 4, G3, MyDrawResults, False, OptAxisType)
                             AxType.Add(A3)
                             MyGR.Add(G3)
                     End Select
@@ -446,7 +447,7 @@ Partial Module MOD_DrawHelicalPileResults
                             Dim Hmax As Double
                             ReturnMaxMinHreact(MyN, Hmin, Hmax, t1.MyPile.MyRes.StressPoints(MyN), OptAxisType)
                             MyGR.Xmax = Math.Max(MyGR.Xmax, Hmax)
-                            MyGR.Xmin = Math.Max(MyGR.Xmin, Hmin)
+                            MyGR.Xmin = Math.Min(MyGR.Xmin, Hmin)
                         Next
                     Next
                     ' When wave or flow pressures are shown, they widen the same axis as the
@@ -503,7 +504,7 @@ Partial Module MOD_DrawHelicalPileResults
                             Dim Dmax As Double
                             ReturnMaxMinDX(MyN, Dmin, Dmax, t1.MyPile.MyRes.StressPoints(MyN))
                             MyGR.Xmax = Math.Max(MyGR.Xmax, Dmax)
-                            MyGR.Xmin = Math.Max(MyGR.Xmin, Dmin)
+                            MyGR.Xmin = Math.Min(MyGR.Xmin, Dmin)
                         Next
                     Next
 
