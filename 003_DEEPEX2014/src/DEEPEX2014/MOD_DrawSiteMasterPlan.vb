@@ -132,8 +132,8 @@ Module MOD_DrawSiteMasterPlan
                     MyG.ScaleX = MyG1.ScaleX
                     MyG.ScaleY = MyG1.ScaleY
                 End If
-                CX = (P1.X - P0.X) / (MyScaleXY) + S.MapRef.RefX
-                CY = (S.MapRef.RefY - (P1.Y - P0.Y) / (MyScaleXY))
+                CX = (P1.X - P0.X) * (MyScaleXY) + S.MapRef.RefX
+                CY = (S.MapRef.RefY - (P1.Y - P0.Y) * (MyScaleXY))
 
                 Plan_Scales(MyG, CX, CY, MyScaleXY, MyW, MyH)
                 Dim OFFX As Double
@@ -154,6 +154,7 @@ Module MOD_DrawSiteMasterPlan
                         g.DrawLine(DxfPen, CSng(LOCP.X - 10), CSng(LOCP.Y - 10), CSng(LOCP.X + 10), CSng(LOCP.Y + 10))
                         g.DrawLine(DxfPen, CSng(LOCP.X + 10), CSng(LOCP.Y - 10), CSng(LOCP.X - 10), CSng(LOCP.Y + 10))
                         g.DrawEllipse(DxfPen, CSng(LOCP.X - 10), CSng(LOCP.Y - 10), 20, 20)
+                        DxfPen.Dispose()
 
 
                         OFFX = (LOCP.X * MyScaleXY) - fX
@@ -347,12 +348,12 @@ Module MOD_DrawSiteMasterPlan
                     Dim FDIV As Object = 5
                     Dim S3 As String = ""
                     Select Case ContourGraphType
-                        Case 0
-                            S3 = GREEK_DELTA & ".total "
                         Case 1
-                            S3 = GREEK_DELTA & ".x "
+                            S3 = GREEK_DELTA & ".total "
                         Case 2
                             S3 = GREEK_DELTA & ".y "
+                        Case 3
+                            S3 = GREEK_DELTA & ".x "
                     End Select
                     S3 = S3 & "(" & MOD_InclinoViewer.UnitDescribeString(MySite.UnitsDx) & ")"
                     SESTPLAN.DrawGradientBarPixel(g, 250, MYLEG, SV2, SXY, SVal, S3)
@@ -411,7 +412,7 @@ Module MOD_DrawSiteMasterPlan
                     DrawCircles = True
             End Select
 
-            If SENSOR_CONTOURS = SensorGraphDataNames.N_VALUES Then DrawTriangles = False
+            If SENSOR_CONTOURS - 1 = SensorGraphDataNames.N_VALUES Then DrawTriangles = False
 
             If DrawTriangles = True Then
                 MyDTM = SESTPLAN.GetDtm(False)
@@ -490,7 +491,7 @@ Module MOD_DrawSiteMasterPlan
             w.WriteElementString("ShowDisplacements", ShowDisplacements)
             w.WriteElementString("ShowTilts", ShowTilts)
             w.WriteElementString("DisplacementType", DisplacementType)
-            w.WriteElementString("SelectedInclIndex ", SelectedInclIndex)
+            w.WriteElementString("SelectedInclIndex", SelectedInclIndex)
             w.WriteElementString("ContourGraphType", ContourGraphType)
             w.WriteElementString("ShowAlerts", ShowAlerts)
             w.WriteElementString("Sensor_Processed_Result", Sensor_Processed_Result)
@@ -522,7 +523,7 @@ Module MOD_DrawSiteMasterPlan
                     Case "ShowDisplacements" : ShowDisplacements = w1.InnerText
                     Case "ShowTilts" : ShowTilts = w1.InnerText
                     Case "DisplacementType" : DisplacementType = w1.InnerText
-                    Case "SelectedInclIndex " : SelectedInclIndex = w1.InnerText
+                    Case "SelectedInclIndex" : SelectedInclIndex = w1.InnerText
                     Case "ContourGraphType" : ContourGraphType = w1.InnerText
                     Case "ShowAlerts" : ShowAlerts = w1.InnerText
                     Case "Sensor_Processed_Result" : Sensor_Processed_Result = w1.InnerText
