@@ -135,13 +135,14 @@ Partial Module MOD_DrawWallResults
                         If Windex = 1 Then XoAxisEq = (Wres(1).RES.x - Wres(Windex).RES.x) * ScaleX
                     End If
                 Case 1
+                    v11 = DS.Stages(0).GetRightXLimit()
                     Axb = (v11 - Wres(Windex).RES.x) * ScaleX - Axb0
                     If iLast > 0 Then
                         v00 = DS.Stages(MyN).SurfaceL(0).X
                         Axb = (Wres(Windex).RES.x - v00) * ScaleX - Axb0
                         For ii = 1 To iLast
                             v11 = DS.Stages(0).GetRightXLimit()
-                            Axb2 = (v11 - Wres(1).RES.x) * ScaleX - Axb0
+                            Axb2 = (v11 - Wres(ii).RES.x) * ScaleX - Axb0
                             Axb = Math.Min(Axb, Axb2)
                         Next
                     End If
@@ -248,7 +249,7 @@ Partial Module MOD_DrawWallResults
             ' 3 - 30 = 86.67, stored as 87.
             If StackType <> 0 And i >= 0 Then
                 A3 = (Axb - Axb0) / (i + 1) - 30
-                A3 = Math.Max(A3, ResultsLateralStressesTotal)
+                A3 = Math.Max(A3, Axb0)
             ElseIf StackType = 0 Then
             End If
 
@@ -630,12 +631,11 @@ Partial Module MOD_DrawWallResults
                                     Hmin = Math.Min(.RES.HoopMin(MyN), Hmin)
                                     Hmax = Math.Max(.RES.HoopMax(MyN), Hmax)
 
-                                    ' With envelopes shown, the envelope alone sets the range,
-                                    ' replacing the stage and hoop values above rather than
-                                    ' widening them.
+                                    ' With envelopes shown, the envelope also widens the range
+                                    ' set by the stage and hoop values above.
                                     If Show_Envelopes Then
-                                        Hmax = .RES.Pmax / .S
-                                        Hmin = .RES.Pmin / .S
+                                        Hmax = Math.Max(Hmax, .RES.Pmax / .S)
+                                        Hmin = Math.Min(Hmin, .RES.Pmin / .S)
                                     End If
 
                                 Case 5      'hydraulic
@@ -970,7 +970,7 @@ Partial Module MOD_DrawWallResults
                             For i = 0 To i
                                 ' Rightward stacking mirrors this; imin here still holds the value
                                 ' set at the start of the method.
-                                XstartAxis = imin + XstartWall + A3 * i + Axb0 + Axb0 * i
+                                XstartAxis = imin + XstartWall - Xo + A3 * i + Axb0 + Axb0 * i
                                 MyG(i).CustomLocateZeroX = True
                                 MyG(i).CustomLocation.X = XstartAxis + Math.Abs(MyG(i).Xmin) * MyG(i).ScaleX
                                 MODgraphs.DrawXAxis(g, XstartAxis, YofWall, MyG(i), MyFontTitle, MyFont)
