@@ -445,7 +445,7 @@ Partial Module MOD_DesignSectionClass
                                                     MYL.PT(1).Y = ELwaterLeft : MYL.PT(1).X = Find_xVALinBetweenY(ELwaterLeft, PTS(0), PTS(1))
                                                 Else
                                                     MYL.PT(0).Y = Math.Max(ELwaterLeft, PTS(0).Y)
-                                                    MYL.PT(1).X = PTS(1).X : MYL.PT(1).Y = Math.Max(ELwaterLeft, PTS(0).Y)
+                                                    MYL.PT(1).X = PTS(0).X : MYL.PT(1).Y = Math.Max(ELwaterLeft, PTS(0).Y)
                                                 End If
                                                 MYL.PT(2).X = Find_xVALinBetweenY(ELwaterRight, PTS(2), PTS(3)) : MYL.PT(2).Y = ELwaterRight
                                                 MYL.PT(3).X = .Staging(0).S(iStage).GetRightXLimit : MYL.PT(3).Y = ELwaterRight
