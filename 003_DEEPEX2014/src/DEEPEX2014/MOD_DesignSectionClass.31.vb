@@ -462,7 +462,7 @@ Partial Module MOD_DesignSectionClass
                                             surf.PT(1).X = Find_xVALinBetweenY(ELwaterLeft, ptsWLTemplateResults(0), ptsWLTemplateResults(1))
                                             surf.PT(1).Y = ELwaterLeft
 
-                                            If ELwaterRight <= ptsWLTemplateResults(2).Y And ELwaterLeft >= ptsWLTemplateResults(3).Y Then
+                                            If ELwaterRight <= ptsWLTemplateResults(2).Y And ELwaterRight >= ptsWLTemplateResults(3).Y Then
                                                 surf.PT(2).X = Find_xVALinBetweenY(ELwaterRight, ptsWLTemplateResults(2), ptsWLTemplateResults(3))
                                                 surf.PT(2).Y = ELwaterRight
                                                 surf.PT(3).X = DS1.Staging(0).S(stageIndex).GetRightXLimit
@@ -481,7 +481,7 @@ Partial Module MOD_DesignSectionClass
                                         End If
                                     Else 'elerightgreater than eleleft
                                         'check botoom of left slope
-                                        If ptsWLTemplateResults.Count > 3 AndAlso (ELwaterRight <= ptsWLTemplateResults(2).Y And ELwaterLeft >= ptsWLTemplateResults(3).Y) Then
+                                        If ptsWLTemplateResults.Count > 3 AndAlso (ELwaterRight <= ptsWLTemplateResults(2).Y And ELwaterRight >= ptsWLTemplateResults(3).Y) Then
                                             Dim surf As New SurfaceLine
                                             ReDim surf.PT(3)
                                             surf.PT(0).X = DS1.Staging(0).S(stageIndex).SurfaceL(0).X
