@@ -491,7 +491,7 @@ Partial Module MOD_DesignSectionClass
                                                 surf.PT(1).X = Find_xVALinBetweenY(ELwaterLeft, ptsWLTemplateResults(0), ptsWLTemplateResults(1))
                                             Else
                                                 surf.PT(0).Y = Math.Max(ELwaterLeft, ptsWLTemplateResults(0).Y)
-                                                surf.PT(1).X = ptsWLTemplateResults(1).X
+                                                surf.PT(1).X = ptsWLTemplateResults(0).X
                                                 surf.PT(1).Y = Math.Max(ELwaterLeft, ptsWLTemplateResults(0).Y)
                                             End If
                                             surf.PT(2).X = ptsWLTemplateResults(3).X
