@@ -199,7 +199,7 @@ Partial Module MOD_DesignSections
                     Else
                         DumSTR = DumSTR &
                             "Pile Diam: " & Math.Round(MyWL.Diaphragm(0).H, 2) & " " & UL2 & ", @" & Math.Round(MyWL.S, 2) & " " & UL & " O.C." & vbNewLine &
-                            "Ft" & DMstr & " = " & Math.Round(MyWL.FcTP, 2) & "% of Fc" & DMstr & "' , Fc" & DMstr & "= " & Math.Round(MyWL.Fc, 2) & UFy
+                            "Ft" & DMstr & " = " & Math.Round(MyWL.FcTP, 2) & "% of Fc" & DMstr & ", Fc" & DMstr & "= " & Math.Round(MyWL.Fc, 2) & UFy
                     End If
                 End If
 
@@ -236,7 +236,7 @@ Partial Module MOD_DesignSections
             Case Is = 6
             Case Is = 7
                 DumSTR = DumSTR &
-                    "Concrete density: " & Math.Round(MyWL.gConc, 3) & " " & UgMat & ", Fy" & DMstr & "Rebars = " & Math.Round(MyWL.FyRebar, 2) & " " & UFy & ", Fc" & DMstr & "'= " & Math.Round(MyWL.Fc, 2) & UFy 'REFER TO AaSHTO 13.5.4.2, P.692
+                    "Concrete density: " & Math.Round(MyWL.gConc, 3) & " " & UgMat & ", Fy" & DMstr & "Rebars = " & Math.Round(MyWL.FyRebar, 2) & " " & UFy & ", Fc" & DMstr & "= " & Math.Round(MyWL.Fc, 2) & UFy 'REFER TO AaSHTO 13.5.4.2, P.692
             Case Is = 8
                 ' Only Beam.Type 0 (H-pile) and 1 (pipe) add a section line. Any other type gets
                 ' only the Fy line.
