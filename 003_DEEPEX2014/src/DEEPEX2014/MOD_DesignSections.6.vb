@@ -248,10 +248,10 @@ Partial Module MOD_DesignSections
                             ' modes add no second line.
                             Select Case MyWL.PlainConcreteCodeMode
                                 Case 0
-                                    MyStr &= "Ft" & SheetFyString & " = " & Math.Round(MyWL.FcTP, 2) & "% of Fc" & SheetFyString & "' , Fc" & SheetFyString & "'= " & Math.Round(MyWL.Fc, 2) & UnitStress
+                                    MyStr &= "Ft" & SheetFyString & " = " & Math.Round(MyWL.FcTP, 2) & "% of Fc" & SheetFyString & ", Fc" & SheetFyString & "= " & Math.Round(MyWL.Fc, 2) & UnitStress
                                 Case 1
                                     Dim FtX As Double = 0.6 * RCsolver.ACI_318_fcTension(MyWL.Fc, MyI, Nothing)
-                                    MyStr &= "ACI " & GREEK_PHI & "Ft=" & Math.Round(FtX, 2) & MyI.UnitFy & " , Fc" & SheetFyString & "'= " & Math.Round(MyWL.Fc, 2) & UnitStress
+                                    MyStr &= "ACI " & GREEK_PHI & "Ft=" & Math.Round(FtX, 2) & MyI.UnitFy & " , Fc" & SheetFyString & "= " & Math.Round(MyWL.Fc, 2) & UnitStress
                                 Case Else
                             End Select
                         End If
@@ -310,10 +310,10 @@ Partial Module MOD_DesignSections
                         MyStr &= "Pile Diam: " & Math.Round(MyWL.Diaphragm(0).H, 2) & " " & UnitLength & ", @" & Math.Round(MyWL.S, 2) & " " & UnitLbeam & " O.C." & vbCrLf
                         Select Case MyWL.PlainConcreteCodeMode
                             Case 0
-                                MyStr &= "Ft" & SheetFyString & " = " & Math.Round(MyWL.FcTP, 2) & "% of Fc" & SheetFyString & "' , Fc" & SheetFyString & "'= " & Math.Round(MyWL.Fc, 2) & UnitStress
+                                MyStr &= "Ft" & SheetFyString & " = " & Math.Round(MyWL.FcTP, 2) & "% of Fc" & SheetFyString & ", Fc" & SheetFyString & "= " & Math.Round(MyWL.Fc, 2) & UnitStress
                             Case 1
                                 Dim FtX As Double = 0.6 * RCsolver.ACI_318_fcTension(MyWL.Fc, MyI, Nothing)
-                                MyStr &= "ACI " & GREEK_PHI & "Ft=" & Math.Round(FtX, 2) & UnitStress & " , Fc" & SheetFyString & "'= " & Math.Round(MyWL.Fc, 2) & UnitStress
+                                MyStr &= "ACI " & GREEK_PHI & "Ft=" & Math.Round(FtX, 2) & UnitStress & " , Fc" & SheetFyString & "= " & Math.Round(MyWL.Fc, 2) & UnitStress
                             Case Else
                         End Select
                     End If
@@ -342,10 +342,10 @@ Partial Module MOD_DesignSections
                         MyStr &= "Pile Diam: " & Math.Round(MyWL.Diaphragm(0).H, 2) & " " & UnitLength & ", @" & Math.Round(MyWL.S, 2) & " " & UnitLbeam & " O.C." & vbCrLf
                         Select Case MyWL.PlainConcreteCodeMode
                             Case 0
-                                MyStr &= "Ft" & SheetFyString & " = " & Math.Round(MyWL.FcTP, 2) & "% of Fc" & SheetFyString & "' , Fc" & SheetFyString & "'= " & Math.Round(MyWL.Fc, 2) & UnitStress
+                                MyStr &= "Ft" & SheetFyString & " = " & Math.Round(MyWL.FcTP, 2) & "% of Fc" & SheetFyString & ", Fc" & SheetFyString & "= " & Math.Round(MyWL.Fc, 2) & UnitStress
                             Case 1
                                 Dim FtX As Double = 0.6 * RCsolver.ACI_318_fcTension(MyWL.Fc, MyI, Nothing)
-                                MyStr &= "ACI " & GREEK_PHI & "Ft=" & Math.Round(FtX, 2) & UnitStress & " , Fc" & SheetFyString & "'= " & Math.Round(MyWL.Fc, 2) & UnitStress
+                                MyStr &= "ACI " & GREEK_PHI & "Ft=" & Math.Round(FtX, 2) & UnitStress & " , Fc" & SheetFyString & "= " & Math.Round(MyWL.Fc, 2) & UnitStress
                             Case Else
                         End Select
                     End If
@@ -444,7 +444,7 @@ Partial Module MOD_DesignSections
             Case WallType_Class.Custom_WallType
 
             Case WallType_Class.GravityRetainingWall
-                MyStr &= "Concrete density: " & Math.Round(MyWL.gConc, 3) & " " & UnitG & ", Fy" & SheetFyString & "Rebars = " & Math.Round(MyWL.FyRebar, 2) & " " & UnitStress & ", Fc" & SheetFyString & "'= " & Math.Round(MyWL.Fc, 2) & UnitStress
+                MyStr &= "Concrete density: " & Math.Round(MyWL.gConc, 3) & " " & UnitG & ", Fy" & SheetFyString & "Rebars = " & Math.Round(MyWL.FyRebar, 2) & " " & UnitStress & ", Fc" & SheetFyString & "= " & Math.Round(MyWL.Fc, 2) & UnitStress
 
             Case WallType_Class.CombinedSheetPiling
                 ' Beam.Type 0 is an H-pile and 1 is a pipe pile. Any other type writes no section
