@@ -149,7 +149,7 @@ Partial Module MOD_DesignSections
                     Else
                         TEMP = TEMP & "Pile Diam: " & System.Math.Round(MyWL.Diaphragm(0).H, 2) & " " & U3 & ", @" & System.Math.Round(MyWL.S, 2) & " " & U5 & " O.C." & vbCrLf
                         ' FcTP is printed as a percentage of Fc, for example 10 means 10% of Fc.
-                        TEMP = TEMP & "Ft" & KFT & " = " & System.Math.Round(MyWL.FcTP, 2) & "% of Fc" & KFT & "' , Fc" & KFT & "= " & System.Math.Round(MyWL.Fc, 2) & CSM
+                        TEMP = TEMP & "Ft" & KFT & " = " & System.Math.Round(MyWL.FcTP, 2) & "% of Fc" & KFT & ", Fc" & KFT & "= " & System.Math.Round(MyWL.Fc, 2) & CSM
                     End If
 
                 End If
@@ -169,14 +169,14 @@ Partial Module MOD_DesignSections
                         End If
                     Else
                         TEMP = TEMP & "Pile Diam: " & System.Math.Round(MyWL.Diaphragm(0).H, 2) & " " & U3 & ", @" & System.Math.Round(MyWL.S, 2) & " " & U5 & " O.C." & vbCrLf
-                        TEMP = TEMP & "Ft" & KFT & " = " & System.Math.Round(MyWL.FcTP, 2) & "% of Fc" & KFT & "' , Fc" & KFT & "'= " & System.Math.Round(MyWL.Fc, 2) & CSM
+                        TEMP = TEMP & "Ft" & KFT & " = " & System.Math.Round(MyWL.FcTP, 2) & "% of Fc" & KFT & ", Fc" & KFT & "= " & System.Math.Round(MyWL.Fc, 2) & CSM
                     End If
 
                 End If
             Case Is = 3
                 If Not MyWL.UseReinforcement Then
                     TEMP = TEMP & "Pile: " & MyWL.Beam.DES & ", Sxx= " & System.Math.Round(MyWL.Beam.Sxx, 2) & " " & U4 & ", @" & System.Math.Round(MyWL.S, 2) & " " & U5 & " O.C." & vbCrLf
-                    TEMP = TEMP & "Fy" & KFT & "Beam = " & System.Math.Round(MyWL.FySteel, 2) & " " & CSM & ", Fc" & KFT & "'= " & System.Math.Round(MyWL.Fc, 2) & CSM
+                    TEMP = TEMP & "Fy" & KFT & "Beam = " & System.Math.Round(MyWL.FySteel, 2) & " " & CSM & ", Fc" & KFT & "= " & System.Math.Round(MyWL.Fc, 2) & CSM
                 Else
                     If Not MyWL.UsePlainConcrete Then
                         TEMP = TEMP & "Pile Diam: " & System.Math.Round(MyWL.Diaphragm(0).H, 2) & " " & U3 & ", " & System.Math.Round(MyWL.Diaphragm(0).RStop(0).N, 2) & " Rebars " & MyWL.Diaphragm(0).RStop(0).R.Name & ", @" & System.Math.Round(MyWL.S, 2) & " " & U5 & " O.C." & vbCrLf
@@ -187,7 +187,7 @@ Partial Module MOD_DesignSections
                         End If
                     Else
                         TEMP = TEMP & "Pile Diam: " & System.Math.Round(MyWL.Diaphragm(0).H, 2) & " " & U3 & ", @" & System.Math.Round(MyWL.S, 2) & " " & U5 & " O.C." & vbCrLf
-                        TEMP = TEMP & "Ft" & KFT & " = " & System.Math.Round(MyWL.FcTP, 2) & "% of Fc" & KFT & "' , Fc" & KFT & "= " & System.Math.Round(MyWL.Fc, 2) & CSM
+                        TEMP = TEMP & "Ft" & KFT & " = " & System.Math.Round(MyWL.FcTP, 2) & "% of Fc" & KFT & ", Fc" & KFT & "= " & System.Math.Round(MyWL.Fc, 2) & CSM
                     End If
 
                 End If
@@ -215,7 +215,7 @@ Partial Module MOD_DesignSections
 
             Case Is = 6
             Case Is = 7
-                TEMP = TEMP & "Concrete density: " & System.Math.Round(MyWL.gConc, 3) & " " & C5 & ", Fy" & KFT & "Rebars = " & System.Math.Round(MyWL.FyRebar, 2) & " " & CSM & ", Fc" & KFT & "'= " & System.Math.Round(MyWL.Fc, 2) & CSM
+                TEMP = TEMP & "Concrete density: " & System.Math.Round(MyWL.gConc, 3) & " " & C5 & ", Fy" & KFT & "Rebars = " & System.Math.Round(MyWL.FyRebar, 2) & " " & CSM & ", Fc" & KFT & "= " & System.Math.Round(MyWL.Fc, 2) & CSM
             Case Is = 10
                 ' Timber thickness is W scaled by ConvLD and rounded to RoundDX places. Fb is
                 ' looked up in P3.Timber at TimberMatIndex, so that index must be valid.
