@@ -572,11 +572,11 @@ Partial Module MOD_DesignSections
                     SupportsString = "Free earth"
                 End If
                 ' ADDTXT stays empty unless the CALTRANS cantilever method applies with zero
-                ' supports. The line break that follows is written in every case.
+                ' supports. The line break that follows is written unless the text already ends with one.
                 If DS.Staging(Windex).S(MyN).CALTRANS_Settings.UseCantileverDeflectionMethod And SpN = 0 Then
-                    ADDTXT = ": CALTRANS - D_Fix=" & Math.Round(DS.Staging(Windex).S(MyN).CALTRANS_Settings.DoFixDepthPercent, 1) & "%)"
+                    ADDTXT = ": CALTRANS - D_Fix=" & Math.Round(DS.Staging(Windex).S(MyN).CALTRANS_Settings.DoFixDepthPercent, 1) & "%"
                 End If
-                SupportsString &= ADDTXT & vbCrLf
+                If Not SupportsString.EndsWith(vbCrLf) Then SupportsString &= ADDTXT & vbCrLf
             End If
             ' The section text ends without a line break, so this leading one starts the support
             ' text on a new line.
