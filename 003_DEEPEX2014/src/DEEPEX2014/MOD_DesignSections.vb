@@ -137,6 +137,7 @@ Partial Module MOD_DesignSections
 
             If P3.ExtrudedStructures.Count > 0 Then
                 For Each [Structure] As ExtrudedStructure In P3.ExtrudedStructures
+                    Try
                     If [Structure].IntersectsWithCrossSection(WallX, WallY, THETArad, LeftBound, RightBound) Then
                         If [Structure].IsActive(MyN) Then
                             ' The call returns only this structure's stress, so the running total
@@ -147,6 +148,9 @@ Partial Module MOD_DesignSections
                             SZ_ETS += tempSZ
                         End If
                     End If
+                    Catch exStructure As Exception
+
+                    End Try
                 Next
             End If
         Catch ex As Exception
