@@ -177,6 +177,9 @@ Module MOD_DirectShear
             n.Water_Content = Me.Water_Content
             n.Dry_Density = Me.Dry_Density
             n.Wet_Density = Me.Wet_Density
+            For Each RR In Me.Readings
+                n.Readings.Add(RR.Clone)
+            Next
             Return n
         End Function
     End Class
