@@ -1283,17 +1283,18 @@ SkipRv:
         Dim MyOut As Boolean = False
         Dim nP As Integer = x.GetUpperBound(0)
         Dim S As Double
-        If nP = 0 Then Return True
+        If nP <= 0 Then Return True
         Dim X0, Y0, X1, Y1 As Double
         X0 = x(0)
         Y0 = y(0)
-        For I = 1 To nP - 1
+        For I = 1 To nP
             X1 = x(I)
             Y1 = y(I)
             S = S + Mod_Math.AreaUnderLineSegment(X0, Y0, X1, Y1)
             X0 = X1
             Y0 = Y1
         Next
+        S = S + Mod_Math.AreaUnderLineSegment(X0, Y0, x(0), y(0))
         If S >= 0 Then MyOut = True
         Return MyOut
     End Function
@@ -1308,13 +1309,14 @@ SkipRv:
         Dim X0, Y0, X1, Y1 As Double
         X0 = p(0).x
         Y0 = p(0).y
-        For I = 1 To nP - 1
+        For I = 1 To nP
             X1 = p(I).x
             Y1 = p(I).y
             S = S + Mod_Math.AreaUnderLineSegment(X0, Y0, X1, Y1)
             X0 = X1
             Y0 = Y1
         Next
+        S = S + Mod_Math.AreaUnderLineSegment(X0, Y0, p(0).x, p(0).y)
         If S >= 0 Then MyOut = True
         Return MyOut
     End Function
@@ -1327,13 +1329,14 @@ SkipRv:
         Dim X0, Y0, X1, Y1 As Double
         X0 = p(0).X
         Y0 = p(0).Y
-        For I = 1 To nP - 1
+        For I = 1 To nP
             X1 = p(I).X
             Y1 = p(I).Y
             S = S + Mod_Math.AreaUnderLineSegment(X0, Y0, X1, Y1)
             X0 = X1
             Y0 = Y1
         Next
+        S = S + Mod_Math.AreaUnderLineSegment(X0, Y0, p(0).X, p(0).Y)
         If S >= 0 Then MyOut = True
         Return MyOut
     End Function
