@@ -1226,6 +1226,8 @@ SkipRv:
         Catch ex As Exception
 
         End Try
+        myGRP.Dispose()
+        MSB.Dispose()
 
     End Sub
 
