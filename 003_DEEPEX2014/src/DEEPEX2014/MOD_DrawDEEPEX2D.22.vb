@@ -103,7 +103,12 @@ skipL:
                 Else
 
                 End If
+                gDraw.Dispose()
             End If
+            PenLoad.Dispose()
+            BrushM.Dispose()
+            BrushText.Dispose()
+            myBrush.Dispose()
 
 
         End Sub
@@ -190,14 +195,14 @@ skipL:
                 YY1 = Yo + (MyG.Ymax - MyWW.RES.EL(MyWW.RES.iMaxN)) * ScaleY
                 ' The label width is subtracted so the negative label ends at its anchor, while
                 ' the positive label starts 5 pixels past its anchor.
-                X1 = X0 + (MyWW.RES.MmaxN / MyWW.S) * SCLDraw - tW.Width
+                X1 = X0 - (MyWW.RES.MmaxN / MyWW.S) * SCLDraw - tW.Width
                 g.DrawString(StrLabel, MyFont, BrushText, X1, YY1)
 
                 StrLabel = Math.Round(MyWW.RES.MmaxP / MyWW.S, 2)
                 StrLabel = StrLabel & MyI.UnitM & "/" & MyI.UnitL ' "m/m"
 
                 YY1 = Yo + (MyG.Ymax - MyWW.RES.EL(MyWW.RES.iMaxP)) * ScaleY
-                X1 = X0 + (MyWW.RES.MmaxP / MyWW.S) * SCLDraw + 5
+                X1 = X0 - (MyWW.RES.MmaxP / MyWW.S) * SCLDraw + 5
                 g.DrawString(StrLabel, MyFont, BrushText, X1, YY1)
 
             Catch ex As Exception
