@@ -70,6 +70,9 @@ Partial Module MOD_DrawDeepEX2D
 
             ' Screen fonts replace the three pixel fonts but not the toe FS font.
             If UseScreenFontsB = True Then
+                MyFONT.Dispose()
+                MyFONTM.Dispose()
+                MyFONTL.Dispose()
                 MyFONT = MyFontSmall
                 MyFONTM = MyFontMedium
                 MyFONTL = MyFontLarge
@@ -260,9 +263,9 @@ Partial Module MOD_DrawDeepEX2D
                 plot = v2
                 aCol = ShowTransparentLevel
                 aColb = Math.Max(aCol + 55, 0)
-                ' aColb is the load alpha, 125 above aCol and capped at 256. For example, aCol =
+                ' aColb is the load alpha, 125 above aCol and capped at 255. For example, aCol =
                 ' 100 gives 225.
-                aColb = Math.Min(aCol + 125, 256)
+                aColb = Math.Min(aCol + 125, 255)
             End If
 
             Dim wAssume As Boolean = 0
@@ -630,7 +633,7 @@ Partial Module MOD_DrawDeepEX2D
 
                             ' The inner stage's table runs from x1 to the project's right edge,
                             ' not to that stage's own right limit.
-                            DrawGroundWaterTable(g, DS.Staging(i).S(MyN).Water, DS.Staging(i).S(MyN), MyN, Xo, Zo, MyG, MyI, DS.Staging(1).MyWall, True, x1, DS.ProjectInfo.Right, plot, aCol, MyFONT, P3, haveCalc)
+                            DrawGroundWaterTable(g, DS.Staging(i).S(MyN).Water, DS.Staging(i).S(MyN), MyN, Xo, Zo, MyG, MyI, DS.Staging(i).MyWall, True, x1, DS.ProjectInfo.Right, plot, aCol, MyFONT, P3, haveCalc)
 
 
                         End If
@@ -658,6 +661,7 @@ Partial Module MOD_DrawDeepEX2D
 
 
                             DS.Staging(0).S(MyN).Water.TransientSurface.Draw(g, Xo, Zo, MyG, penUNSAT_SURFACE)
+                            penUNSAT_SURFACE.Dispose()
 
                         End If
                     End If
@@ -671,6 +675,7 @@ Partial Module MOD_DrawDeepEX2D
                             penSWCC.DashStyle = Drawing2D.DashStyle.Dash
 
                             DrawLinePath(g, Xo, Zo, MyG, penSWCC, uns.SWCCline)
+                            penSWCC.Dispose()
 
                         End If
                     End If
@@ -1109,6 +1114,7 @@ Partial Module MOD_DrawDeepEX2D
                         sect.myline.Draw(g, Xo, Zo, MyG, p6)
 
                     Next
+                    p6.Dispose()
                 Catch ex As Exception
 
                 End Try
@@ -1377,6 +1383,13 @@ Partial Module MOD_DrawDeepEX2D
             Catch ex As Exception
 
             End Try
+
+            MyFONT_ToeFS.Dispose()
+            If UseScreenFontsB = False Then
+                MyFONT.Dispose()
+                MyFONTM.Dispose()
+                MyFONTL.Dispose()
+            End If
         End Sub
     End Class
 
