@@ -254,6 +254,7 @@ Partial Module MOD_DrawDeepEX2D
 
                 column = column + 1
             Next
+            MySolidBrush.Dispose()
 
 
         End Sub
@@ -313,6 +314,8 @@ Partial Module MOD_DrawDeepEX2D
             Zo = Zo + 20
 
             UpdateExcavationStages(P3, DS, MyF, Xo + MyWidth, Zo + MyHeight, MyI, MyG, MyN, Xo + 30, Zo, Show_InfoOnSideB, Show_AssumtionsInBottomB, False, MyDrawMyResults, DSindex, FontSizeSmall, FontSizeMed, FontSizeLarge, False, -1, -1)
+            myPen.Dispose()
+            MyBrush.Dispose()
 
         End Sub
 
@@ -401,11 +404,13 @@ Partial Module MOD_DrawDeepEX2D
                 shape1.AddLine(x1, Y1, xm0, Ym0)
 
                 ev.Graphics.FillPath(MyBrush, shape1)
+                shape1.Dispose()
 
             Catch ex As Exception
                 ' Any failure is shown to the user in a message box, and nothing is filled.
                 MsgBox(ex.ToString())
             End Try
+            MyBrush.Dispose()
         End Sub
 
         ''' <summary>
@@ -525,7 +530,7 @@ Partial Module MOD_DrawDeepEX2D
                     End If
 
                     ' Steeper leaders centre the text on the tail, TICK2 plus one text height
-                    ' above it.
+                    ' above it, or TICK2 below it when the tail lies below the tip.
                     If Math.Abs(slope) >= 0.1 Then
 
                         If yM >= ya Then
@@ -539,7 +544,7 @@ Partial Module MOD_DrawDeepEX2D
 
 
                             xT1 = xa - Ancho / 2
-                            Yt1 = ya - TICK2 - Alto
+                            Yt1 = ya + TICK2
                             xT2 = xT1 + Ancho
                             Yt2 = Alto * 2
 
