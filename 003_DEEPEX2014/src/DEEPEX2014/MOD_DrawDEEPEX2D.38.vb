@@ -134,6 +134,7 @@ Partial Module MOD_DrawDeepEX2D
             myPath.CloseFigure()
             gr.FillPath(MyFillBrush, myPath)
             gr.DrawPath(Pens.Black, myPath)
+            myPath.Dispose()
 
             If ShowSeals Then
                 Dim ScLimit As Double = 50
@@ -163,6 +164,7 @@ Partial Module MOD_DrawDeepEX2D
 
             gr.FillPath(MyFillBrush, MyPATH)
             gr.DrawPath(MyPEN, MyPATH)
+            MyPATH.Dispose()
         End Sub
         Public Shared Sub DrawSegmentalRightLayoutView(ByRef gr As Graphics, ByRef MyG As GraphSetting, ByRef Xc As Double, ByRef yC As Double, ByRef MyI As ProjectInformation,
                                                        ByRef o As TunnelRingTemplate, ByRef AngOffsetDEG As Double, ByRef TD As TunnelSegmentSectionHolder, ByRef Xo As Integer, ByRef Yo As Integer)
