@@ -167,8 +167,7 @@ Partial Module MOD_DrawDeepEX2D
                             End If
                         End If
                     Next
-                    ' Without a labelled peak each end label takes the angle of its end segment.
-                    ' Otherwise end labels reuse the angle left by the last pass of the loop.
+                    ' Each end label takes the angle of its end segment.
                     If Not MyKNAflag Then
                         'At tunnel's left side
                         c = 0
@@ -193,6 +192,7 @@ Partial Module MOD_DrawDeepEX2D
                         'At tunnel's left side
                         If Not VALI(0) = 0 Then
                             c = 0
+                            myAngeBUfferR = LabelAngleR(X, Z, c, fixangle)
                             y = Yo + (MyG.Ymax - Z(c)) * my + VALI(c) * SCLDraw * Math.Sin(myAngeBUfferR) + Offset * Math.Sin(myAngeBUfferR) * my
                             xP = Xo + (X(c) - MyG.Xmin) * mx - VALI(c) * SCLDraw * Math.Cos(myAngeBUfferR) - Offset * Math.Cos(myAngeBUfferR) * mx
                             myValue = Math.Round(VALI(c), iR) & MyUnit
@@ -201,6 +201,7 @@ Partial Module MOD_DrawDeepEX2D
 
                         'At tunnel's right side
                         c = ArrayMax
+                        myAngeBUfferR = LabelAngleR(X, Z, c, fixangle)
                         y = Yo + (MyG.Ymax - Z(c)) * my + VALJ(c) * SCLDraw * Math.Sin(myAngeBUfferR) + Offset * Math.Sin(myAngeBUfferR) * my
                         xP = Xo + (X(c) - MyG.Xmin) * mx - VALJ(c) * SCLDraw * Math.Cos(myAngeBUfferR) - Offset * Math.Cos(myAngeBUfferR) * mx
                         If Not VALJ(c) = 0 Then
