@@ -480,11 +480,13 @@ Partial Public Class DrawDeepEX2D
 
             eParams.Param(0) = New System.Drawing.Imaging.EncoderParameter(encoder, 21L)
             img1.SaveAdd(img, eParams)
+            img.Dispose()
 
         Next
         ' Finish by closing out the file
         eParams.Param(0) = New System.Drawing.Imaging.EncoderParameter(encoder, 20L)
         img1.SaveAdd(eParams)
+        img1.Dispose()
 
     End Sub
 
