@@ -171,6 +171,7 @@ Partial Module MOD_DrawDeepEX2D
                         Draw_HDD_StressChecks_Operational(g, s, MyG, tmp, Xo, Yo, MyFontMedium, MyI)
                     Next
             End Select
+            MyG2.YaxisPen.Dispose()
 
         End Sub
 
