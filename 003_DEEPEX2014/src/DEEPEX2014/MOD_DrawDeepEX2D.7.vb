@@ -311,6 +311,7 @@ Partial Module MOD_DrawDeepEX2D
                     End Try
                 End If
             End If
+            brushfaceR.Dispose() : brushfaceC.Dispose() : MyPenN.Dispose() : MyPenV.Dispose()
         End Sub
 
         Public Shared Sub DrawFixedSupport(ByRef g As Graphics, ByRef MySP As Support, MyStage As Integer, ByVal Xo As Integer, ByVal Yo As Integer, ByRef MyG As GraphSetting, MyI As ProjectInformation, ByRef ShowTransparentB As Boolean, ByRef TranLevel As Integer)
@@ -373,6 +374,7 @@ Partial Module MOD_DrawDeepEX2D
             End If
             g.FillEllipse(brushface, OC2, OC3, R1, R1)
             g.DrawEllipse(MyPen, OC2, OC3, R1, R1)
+            MyPen.Dispose() : brushface.Dispose()
 
         End Sub
 
