@@ -371,7 +371,7 @@ Namespace DEEPEX2014
                         cappath.AddLine(Xtip, ytip - tipInt, Xtip, ytip + tipInt)
                         cappath.AddLine(Xtip, ytip + tipInt, xx, yy + tipInt)
                         cappath.AddLine(xx, yy + tipInt, xx, yy - tipInt)
-
+                        p = xx
 
                     End If
 
