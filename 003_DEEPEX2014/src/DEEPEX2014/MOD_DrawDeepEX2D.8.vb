@@ -426,6 +426,9 @@ Namespace DEEPEX2014
 
                 End Try
 
+                cappath.Dispose()
+                MyBrush.Dispose()
+                MyPen.Dispose()
 
             End Sub
 
