@@ -1283,6 +1283,9 @@ Module MOD_DrawGeotests
             If SA.CF_Ln_c > 0 Then NvalC2 = " + " Else NvalC2 = " "
             Describe = "qf= " & CStr(Math.Round(SA.CF_Ln_a, 3)) & "x Ln(p" & " + 1)" & NvalC2 & NvalC1 & vbNewLine
             g.DrawString(Describe, Curve_Font, myfillcolor, finalx, finalY)
+            myPen1.Dispose()
+            myfillcolor.Dispose()
+            Curve_Font.Dispose()
 
 
         End Sub
