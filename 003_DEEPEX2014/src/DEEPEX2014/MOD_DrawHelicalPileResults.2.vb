@@ -135,9 +135,9 @@ Partial Module MOD_DrawHelicalPileResults
             End If
             If MyDrawResults(ResultsNames.Lateral_Flow_Load) Then
                 If MyDrawResults(0) Then
-                    ' If soil, wave and flow are all drawn, FAC has been flipped twice by here and
-                    ' is back to the soil sign.
-                    FAC *= -1
+                    ' After wave loads FAC already has the flipped sign, so it is flipped only
+                    ' when no wave loads are drawn.
+                    If Not MyDrawResults(ResultsNames.Lateral_Wave_Load) Then FAC *= -1
                 Else
                     Dim DmaxW, DminW As Double
                     SetMaxMinWaveAndFlowPressures(MyDrawResults(ResultsNames.Lateral_Wave_Load), MyDrawResults(ResultsNames.Lateral_Flow_Load), MyN, DminW, DmaxW, RES, OptAxisType)
