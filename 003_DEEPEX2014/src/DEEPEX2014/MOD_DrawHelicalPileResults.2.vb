@@ -256,6 +256,7 @@ Partial Module MOD_DrawHelicalPileResults
 
                 'REM p
                 Draw_Pile_AxialLoadDistribution(g, MyN, RES.StressPoints(MyN), MyG, FACp, MyXo, MyYo, DrawResultsSettings(ResultsNames.Axial_LoadDistribution).MyFillBrush, OffsetY, MyDrawResults(ResultsNames.Axial_Load_DistributionAxial))
+                OffsetY += (DminP * FACp / MyG.ScaleX)
                 deltaT = 20 / MyG.ScaleX
                 MySoilFac = 1
             End If
