@@ -274,6 +274,7 @@ Partial Module MOD_DrawHelicalPileResults
                 Y1radius += -FIRST_GRAPH * Math.Abs(Pmax) * SCLAXIAL1 / MyG.ScaleX + pressoffDIST
                 Draw_Pile_AxialLoadDistribution(g, MyN, RES.StressPoints(MyN), MyG, SCLAXIAL1 _
                            , MyXo, MyYo, DrawResultsSettings(42).MyFillBrush, Y1radius, MyDrawResults(37))
+                Y1radius += Pmin * SCLAXIAL1 / MyG.ScaleX
 
                 pressoffDIST = 20 / MyG.ScaleX
                 FIRST_GRAPH = 1
