@@ -460,7 +460,7 @@ Partial Module MOD_DrawHelicalPileResults
                                 Dim Umax As Double
                                 ReturnMaxMinUwave(MyN, Umin, Umax, t1.MyPile.MyRes.StressPoints(MyN), OptAxisType)
                                 MyGR.Xmax = Math.Max(MyGR.Xmax, Umax)
-                                MyGR.Xmin = Math.Max(MyGR.Xmin, Umin)
+                                MyGR.Xmin = Math.Min(MyGR.Xmin, Umin)
                             Next
                         Next
                     End If
@@ -471,7 +471,7 @@ Partial Module MOD_DrawHelicalPileResults
                                 Dim Umax As Double
                                 ReturnMaxMinUflow(MyN, Umin, Umax, t1.MyPile.MyRes.StressPoints(MyN), OptAxisType)
                                 MyGR.Xmax = Math.Max(MyGR.Xmax, Umax)
-                                MyGR.Xmin = Math.Max(MyGR.Xmin, Umin)
+                                MyGR.Xmin = Math.Min(MyGR.Xmin, Umin)
                             Next
                         Next
                     End If
@@ -494,7 +494,7 @@ Partial Module MOD_DrawHelicalPileResults
                             Dim Vmax As Double
                             ReturnMaxMinShear(MyN, Vmin, Vmax, t1.MyPile.MyRes.StressPoints(MyN), OptAxisType)
                             MyGR.Xmax = Math.Max(MyGR.Xmax, Vmax)
-                            MyGR.Xmin = Math.Max(MyGR.Xmin, Vmin)
+                            MyGR.Xmin = Math.Min(MyGR.Xmin, Vmin)
                         Next
                     Next
 
@@ -516,7 +516,7 @@ Partial Module MOD_DrawHelicalPileResults
                             Dim Pmax As Double
                             ReturnMaxMinP(MyN, Pmin, Pmax, t1.MyPile.MyRes.StressPoints(MyN), MyDrawResults(37))
                             MyGR.Xmax = Math.Max(MyGR.Xmax, Pmax)
-                            MyGR.Xmin = Math.Max(MyGR.Xmin, Pmin)
+                            MyGR.Xmin = Math.Min(MyGR.Xmin, Pmin)
                         Next
                     Next
             End Select
