@@ -503,7 +503,11 @@ Partial Module MOD_DrawHelicalPileResults
                         For Each t1 As FootingPile In f1.Piles
                             Dim Dmin As Double
                             Dim Dmax As Double
-                            ReturnMaxMinDX(MyN, Dmin, Dmax, t1.MyPile.MyRes.StressPoints(MyN))
+                            Select Case OptAxisType
+                                Case 0 : ReturnMaxMinDX(MyN, Dmin, Dmax, t1.MyPile.MyRes.StressPoints(MyN))
+                                Case 1 : ReturnMaxMinDY(MyN, Dmin, Dmax, t1.MyPile.MyRes.StressPoints(MyN))
+                                Case 2 : ReturnMaxMinComb(MyN, Dmin, Dmax, t1.MyPile.MyRes.StressPoints(MyN))
+                            End Select
                             MyGR.Xmax = Math.Max(MyGR.Xmax, Dmax)
                             MyGR.Xmin = Math.Min(MyGR.Xmin, Dmin)
                         Next
