@@ -240,7 +240,7 @@ Namespace DEEPEX2014
                 ' For a wall element, the force arrays from the earlier critical-stage call are
                 ' kept. LbNeg and LbPos stay 0 until they are defaulted to 1 below.
                 MOD_Walls.CopyWallSection(DS.GetWallSection(WCRIT, P3), NewSection, True, True, True)
-                If Not IsWallElementB Then
+                If Not SteelCritFound Then
                     MOD_Redesign.Redesign_Wall_DetCriticalFull(DS.Staging(WCRIT).Wres, DS, MomentPos, MomentNeg, AxialPos, AxialNeg, ElemNeg, ElemPos, StageNeg, StagePos, CritIndex, WCRIT, NewSection, P3.GeneralInfo)
                     DetermineUnbracedLengthsAtWallElevation(DS, WCRIT, StageNeg(0), StagePos(0), ElemNeg(0), ElemPos(0), LbNeg, LbPos, P3)
                 End If
