@@ -589,6 +589,8 @@ Partial Public Class DrawDeepEX2D
                 sa.Draw2D(g, MyG, PNinactive, -1, Xo, Yo)
             End If
         Next
+        PNactive.Dispose()
+        PNinactive.Dispose()
 
     End Sub
 
