@@ -130,14 +130,7 @@ Partial Module MOD_DrawDeepEX2D
                     MinPoint = Math.Max(0, MinPoint)
 
                     For c = 1 To ArrayMax - 1
-                        If fixangle = 0 Then 'make always down
-                            myAngeBUfferR = -90 / 180 * Math.PI
-                        ElseIf fixangle = 1 Then
-                            myAngeBUfferR = 0
-                        ElseIf fixangle = 2 Then
-                            myAngeBUfferR = Mod_Math.FindAnglefromX(X(c + 1), Z(c + 1), X(c), Z(c))
-                        End If
-                        myAngeBUfferR += Math.PI / 2
+                        myAngeBUfferR = LabelAngleR(X, Z, c, fixangle)
                         ' A peak must be strictly larger in absolute value than both neighbours,
                         ' so flat tops are not labelled.
                         If Math.Abs(VALI(c)) > Math.Abs(VALI(c - 1)) And Math.Abs(VALI(c)) > Math.Abs(VALI(c + 1)) Then
