@@ -567,9 +567,10 @@ jump25:
                             ' = 28 deg gives tan = 0.5317, divided by 1.5 = 0.3545, giving about
                             ' 19.52 deg.
                             If P3.Soils(I).FRpeak >= P3.Soils(I).FRcv Then
-                                Answer = "Clay soil: " & P3.Soils(I).Name & " FRpeak >= FRconstant.volume Change FRpeak to atan(tan(FrCV)/1.5) = " & Math.Round(Math.Atan(Math.Tan(P3.Soils(I).FRcv * Math.PI / 180) / 1.5) * 180 / Math.PI, 3) & " deg?"
+                                Dim FRpeakNew As Double = Math.Round(Math.Atan(Math.Tan(P3.Soils(I).FRcv * Math.PI / 180) / 1.5) * 180 / Math.PI, 3)
+                                Answer = "Clay soil: " & P3.Soils(I).Name & " FRpeak >= FRconstant.volume Change FRpeak to atan(tan(FrCV)/1.5) = " & FRpeakNew & " deg?"
                                 If MsgBox(Answer, vbYesNo, "Integrity check: Clay model issue non-linear analysis.") = MsgBoxResult.Yes Then
-                                    P3.Soils(I).FRpeak = Math.Round(Math.Atan(Math.Tan(P3.Soils(I).FRcv * Math.PI / 180) / 1.5) * 180 / Math.PI, 3)
+                                    P3.Soils(I).FRpeak = FRpeakNew
                                     tempECHO = tempECHO & "Clay soil: " & P3.Soils(I).Name & " FRpeak >= FRconstant.volume Change FRpeak to atan(tan(FrCV)/1.5) = " & Math.Round(P3.Soils(I).FRpeak, 3) & " deg" & vbNewLine
                                     CheckStrut = True
                                 End If
