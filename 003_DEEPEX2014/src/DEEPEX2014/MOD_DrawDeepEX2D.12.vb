@@ -519,7 +519,6 @@ Partial Module MOD_DrawDeepEX2D
         End Sub
 
         Public Shared Sub SetGraphScaleY(ByRef target As Object, ByRef GS As MODgraphs.GraphSetting, ByVal Xo As Integer, ByVal Yo As Integer, ByRef MyInfo As MODprojectInfo.ProjectInformation)
-            GS.ScaleY = (target.Height - Yo) / (MyInfo.Top - MyInfo.Bottom)
             ' Pixels per unit of elevation, leaving 50 px below the plot. Height 650, Yo 100, Ymax
             ' 20 and Ymin -40 give 500 / 60, about 8.33. Ymax and Ymin must already be set and
             ' must differ. target is late bound and must expose Height.
