@@ -44,20 +44,10 @@ Partial Module MOD_DrawDeepEX2D
 
                     'Draw rectangular elements
                     myGP = New GraphicsPath
-                    Dim myAngeBUfferR As Double
-                    ' After the quarter turn added below, 0 gives 0 rad, which moves values along
-                    ' screen x only. 1 gives π/2, which moves them along screen y only. 2 follows
-                    ' the segment direction returned by FindAnglefromX.
-                    If fixangle = 0 Then 'make always down
-                        myAngeBUfferR = -90 / 180 * Math.PI
-                    ElseIf fixangle = 1 Then
-                        myAngeBUfferR = 0
-                    ElseIf fixangle = 2 Then
-                        myAngeBUfferR = Mod_Math.FindAnglefromX(XX(i + 1), ZZ(i + 1), XX(i), ZZ(i))
-                    End If
-                    ' The quarter turn stands the band at right angles to the chosen reference
-                    ' direction.
-                    myAngeBUfferR += Math.PI / 2
+                    ' After the quarter turn, 0 gives 0 rad, which moves values along screen x
+                    ' only. 1 gives π/2, which moves them along screen y only. 2 follows the
+                    ' segment direction returned by FindAnglefromX.
+                    Dim myAngeBUfferR As Double = LabelAngleR(XX, ZZ, i, fixangle)
 
                     y2 = Yo + (MyG.Ymax - ZZ(i)) * my + Offset * Math.Sin(myAngeBUfferR) * my
                     x2 = Xo + (XX(i) - MyG.Xmin) * mx - Offset * Math.Cos(myAngeBUfferR) * mx
@@ -246,8 +236,8 @@ Partial Module MOD_DrawDeepEX2D
 
 
         End Sub
-        ' Label angle at point c, taken from the segment that starts at c, or ends at c for the
-        ' last point.
+        ' Band and label angle at point c, taken from the segment that starts at c, or ends at c
+        ' for the last point.
         Private Shared Function LabelAngleR(ByVal X() As Double, ByVal Z() As Double, ByVal c As Integer, ByVal fixangle As Integer) As Double
             Dim myAngeBUfferR As Double
             If fixangle = 0 Then 'make always down
