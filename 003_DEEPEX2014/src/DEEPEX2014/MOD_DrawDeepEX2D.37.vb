@@ -304,8 +304,9 @@ ErrorHandler:
                     Case 0
 
                 End Select
+            Else
+                d.Dispose()
             End If
-            d.Dispose()
         End Sub
         ''' <summary>
         ''' Plan view. Both types share one eight-point outline of length L, converted with ConvDX,
