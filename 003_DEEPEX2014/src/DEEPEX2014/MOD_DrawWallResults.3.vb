@@ -141,7 +141,6 @@ Partial Module MOD_DrawWallResults
                         v00 = DS.Stages(MyN).SurfaceL(0).X
                         Axb = (Wres(Windex).RES.x - v00) * ScaleX - Axb0
                         For ii = 1 To iLast
-                            v11 = DS.Stages(0).GetRightXLimit()
                             Axb2 = (v11 - Wres(ii).RES.x) * ScaleX - Axb0
                             Axb = Math.Min(Axb, Axb2)
                         Next
