@@ -363,12 +363,9 @@ Partial Module MOD_DeepCommandCenter
                 If (MsgBox(s, MsgBoxStyle.YesNo, MyProgName & ":  Option") = MsgBoxResult.Yes) Then
                     SE.EndNode.Z = y(0)
                 End If
-                SE.EndNode.X = x(1)
-                SE.Angle = Mod_Math.FindAnglefromX(SE.x2, SE.z2, SE.x1, SE.z1) * 180 / PI - 180
-            Else
-                SE.EndNode.X = x(1)
-                SE.Angle = Mod_Math.FindAnglefromX(SE.x2, SE.z2, SE.x1, SE.z1) * 180 / PI - 180
             End If
+            SE.EndNode.X = x(1)
+            SE.Angle = Mod_Math.FindAnglefromX(SE.x2, SE.z2, SE.x1, SE.z1) * 180 / PI - 180
 
             SE.S = 8
             SE.LOff1 = 0.0
