@@ -1929,7 +1929,7 @@ Partial Module MOD_DesignSections
             Catch ex As Exception
                 i = i
                 Try
-                    FRM_Reports.defaultTemplate.defaultTemplate()
+                    FRM_Reports.defaultTemplate = New ReportTemplate()
                 Catch ex2 As Exception
 
                 End Try
@@ -1938,7 +1938,7 @@ Partial Module MOD_DesignSections
             n = TEMPint + 2
         Else
             Try
-                FRM_Reports.defaultTemplate.defaultTemplate()
+                FRM_Reports.defaultTemplate = New ReportTemplate()
             Catch ex As Exception
 
             End Try
