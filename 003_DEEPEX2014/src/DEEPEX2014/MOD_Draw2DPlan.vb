@@ -1216,7 +1216,7 @@ SkipRv:
     Public Sub DrawPlan_PerimeterSurface(ByRef g As Drawing.Graphics, ByRef PER As MOD_Perimeters3D.Perimeter3D, ByRef NN As List(Of MOD_NodeClass.NODE), ByRef NV As List(Of NODE_VAR), ByRef MyG As MODgraphs.GraphSetting, ByRef MyI As MODprojectInfo.ProjectInformation, ByRef Xo As Integer, ByRef YO As Integer, ByRef SCLP As Double, ByRef MyColor As Color, ByRef MyOffset As Double)
 
         Dim nP As Integer = PER.PTS.Count - 1
-        Dim myGRP As New Drawing2D.GraphicsPath
+        Dim myGRP As Drawing2D.GraphicsPath = Nothing
         Dim MSB As New SolidBrush(MyColor)
         Try
             Call PER.GenerateGraphicsPath(NN, NV, MyG, MyI, Xo, YO, SCLP, myGRP, MyOffset)
@@ -1234,7 +1234,7 @@ SkipRv:
     Public Sub DrawPlan_Perimeter3D(ByRef g As Drawing.Graphics, ByRef PER As MOD_Perimeters3D.Perimeter3D, ByRef NN As List(Of MOD_NodeClass.NODE), ByRef NV As List(Of NODE_VAR), ByRef MyG As MODgraphs.GraphSetting, ByRef MyI As MODprojectInfo.ProjectInformation, ByRef Xo As Integer, ByRef YO As Integer, ByRef SCLP As Double, ByRef MyColor As Color, Optional ByRef MyOffset As Double = 0)
 
         Dim nP As Integer = PER.PTS.Count - 1
-        Dim myGRP As New Drawing2D.GraphicsPath
+        Dim myGRP As Drawing2D.GraphicsPath = Nothing
         Dim MSB As New SolidBrush(MyColor)
         Try
             Call PER.GenerateGraphicsPath(NN, NV, MyG, MyI, Xo, YO, SCLP, myGRP, MyOffset)
