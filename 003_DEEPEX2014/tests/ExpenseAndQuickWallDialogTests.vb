@@ -1,0 +1,66 @@
+Imports System.Reflection
+Imports DEEPEX2014
+Imports DEEPEX2014.MOD_SubwayAlignment
+
+''' <summary>
+''' The expense dialog's write-back after a deleted row, the subway line smoothing of its second
+''' point and the wall dialog's length after a typed bottom, each run on plain input through the
+''' program's own code.
+''' </summary>
+Public Class ExpenseAndQuickWallDialogTests
+
+    <Fact>
+    Public Sub ExpenseRowDeletedInTheGridIsDroppedOnOk()
+        Dim kept = MOD_ProjectManagement.Expenses
+        Try
+            Dim ee As New List(Of MOD_ProjectManagement.GeneralExpense)
+            For k = 0 To 5
+                ee.Add(New MOD_ProjectManagement.GeneralExpense)
+            Next
+            ee(0).EXP.Add(New MOD_ProjectManagement.Expense With {.Name = "Pump", .Cost = 100})
+            ee(0).EXP.Add(New MOD_ProjectManagement.Expense With {.Name = "Crane", .Cost = 250})
+            MOD_ProjectManagement.Expenses = ee
+            ' the first loaded row is deleted, then OK: one expense is left, the crane (there were
+            ' two, the second a blank zero-cost one)
+            FormHandlersTests.OpenDialog("FRM_ProjectExpenses",
+                Sub(f)
+                    CType(FormHandlersTests.M(f, "Egrid"), DataTable())(0).Rows(0).Delete()
+                    f.GetType.GetMethod("BTNOk_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {Nothing, EventArgs.Empty})
+                End Sub)
+            Assert.Equal(1, ee(0).EXP.Count)
+            Assert.Equal("Crane", ee(0).EXP(0).Name)
+            Assert.Equal(250.0, ee(0).EXP(0).Cost)
+        Finally
+            MOD_ProjectManagement.Expenses = kept
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub GentlyBentLineKeepsItsSecondPoint()
+        ' four points with bends of about 3 degrees, too gentle to smooth: all four are kept (the
+        ' second point, at x = 100, was lost)
+        Dim A As New SubwayAlignment
+        For Each p In {New Node3D(0, 0, 0), New Node3D(100, 0, 0), New Node3D(200, 5, 0), New Node3D(300, 15, 0)}
+            A.Points.Add(New AlignmentNode With {.Point = p, .Shape = AlignmentNode.SHAPE_LINE})
+        Next
+        Dim smoothed As Boolean = False
+        Using F As New FRM_RadiusAnalysis()
+            F.CalculateForInduvidualPoints(A, 100, smoothed, 80, 9.81)
+        End Using
+        Assert.Equal({0.0, 100.0, 200.0, 300.0}, A.Points.Select(Function(n) n.Point.X).ToArray)
+    End Sub
+
+    <Fact>
+    Public Sub WallBottomTypedInTheDialogSetsItsLength()
+        Dim start As New FormHandlersTests()
+        ' the bottom typed 7.25 below the top: the length box shows 7.25 (it kept the old length,
+        ' which OK then wrote back over the typed bottom)
+        FormHandlersTests.OpenDialog("FRM_QuickWall",
+            Sub(f)
+                Dim top As Double = CDbl(FormHandlersTests.M(f, "TXT_Top").Text)
+                Assert.True(FormHandlersTests.Enter(FormHandlersTests.M(f, "TXT_Bottom"), CStr(top - 7.25)))
+                Assert.Equal(7.25, CDbl(FormHandlersTests.M(f, "TXT_Lwall").Text), 9)
+            End Sub, 0, 0, False, False)
+    End Sub
+
+End Class

@@ -1,0 +1,86 @@
+Imports DEEPEX2014
+
+''' <summary>
+''' Dialogs whose OK with a bad number crashed or half-copied, and the 3D surface reset that did not
+''' open for a surface with no user levels.
+''' </summary>
+Public Class OkWithBadNumberTests
+
+    <Fact>
+    Public Sub RedesignOkWithBadHiddenTextLeavesTheSectionAsItWas()
+        ' Dplus is copied before the hidden Dmax box: "abc" there must not leave Dplus half-copied
+        Dim start As New FormHandlersTests()
+        Dim before As Double = MOD_3D_Project.Project3D.DesignSections(0).DEEP_RED.WL_SP_Dplus
+        FormHandlersTests.OpenDialog("FRM_RedesignOptions",
+            Sub(f)
+                FormHandlersTests.M(f, "TXT_RED_Dplus").Text = CStr(before + 3)
+                FormHandlersTests.M(f, "TXT_RED_Dmax").Text = "abc"
+                FormHandlersTests.Click(FormHandlersTests.M(f, "BTNOk"))
+            End Sub, 0)
+        Assert.Equal(before, MOD_3D_Project.Project3D.DesignSections(0).DEEP_RED.WL_SP_Dplus)
+        Assert.Contains(FormHandlersTests.Boxes, Function(b) b.Contains("Invalid Value"))
+    End Sub
+
+    <Fact>
+    Public Sub RidershipFaresOkWithTextKeepsTheDialogOpen()
+        Dim start As New FormHandlersTests()
+        FormHandlersTests.OpenDialog("FRM_RidershipResponseHolder",
+            Sub(f)
+                FormHandlersTests.M(f, "TXT_FareDaily").Text = "abc"
+                FormHandlersTests.Click(FormHandlersTests.M(f, "BTNOk"))
+                Assert.True(CType(f, Form).Visible)
+            End Sub, New RiderShipResponseProfileCostHolder)
+    End Sub
+
+    <Fact>
+    Public Sub FootingFactorOkWithTextKeepsTheSectionFactor()
+        Dim start As New FormHandlersTests()
+        Dim before As Double = MOD_3D_Project.Project3D.DesignSections(0).SOEfactorOnFootingPiles
+        FormHandlersTests.OpenDialog("FRM_SOE_FOOTING_INTERACT",
+            Sub(f)
+                FormHandlersTests.M(f, "TXT_Factor").Text = "abc"
+                FormHandlersTests.Click(FormHandlersTests.M(f, "BTNOk"))
+            End Sub, 0)
+        Assert.Equal(before, MOD_3D_Project.Project3D.DesignSections(0).SOEfactorOnFootingPiles)
+    End Sub
+
+    <Fact>
+    Public Sub FootingFactorOkWithTextStopsOnlyWhileTheOptionIsOn()
+        Dim start As New FormHandlersTests()
+        Dim DS = MOD_3D_Project.Project3D.DesignSections(0)
+        Dim before As Double = DS.SOEfactorOnFootingPiles
+        Dim kept As Boolean = DS.ConsiderSOEeffectOnFootingPiles
+        Try
+            For Each useIt As Boolean In {True, False}
+                Dim optionOn As Boolean = useIt
+                DS.ConsiderSOEeffectOnFootingPiles = optionOn
+                FormHandlersTests.OpenDialog("FRM_SOE_FOOTING_INTERACT",
+                    Sub(f)
+                        FormHandlersTests.M(f, "TXT_Factor").Text = "abc"
+                        FormHandlersTests.Click(FormHandlersTests.M(f, "BTNOk"))
+                        Assert.Equal(optionOn, CType(f, Form).Visible)
+                    End Sub, 0)
+                Assert.Equal(before, DS.SOEfactorOnFootingPiles)
+            Next
+        Finally
+            DS.ConsiderSOEeffectOnFootingPiles = kept
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SurfaceResetOpensForASurfaceWithoutUserLevels()
+        Dim start As New FormHandlersTests()
+        Dim P = MOD_3D_Project.Project3D
+        P.Surfaces3D.Add(New MOD_Surfaces3D.Surface3D With {.Name = "S", .Zuser = New Double() {}})
+        P.WallPerimeters.Add(New MOD_WallPerimeters.WallPerimeter(False, P))
+        Dim opened As Boolean = False
+        Try
+            FormHandlersTests.OpenDialog("FRM_ResetSurface3DfromAnchors", Sub(f) opened = True)
+        Finally
+            P.Surfaces3D.Clear()
+            P.WallPerimeters.Clear()
+        End Try
+        Assert.True(opened)
+    End Sub
+
+End Class

@@ -1,0 +1,75 @@
+Imports DEEPEX2014
+Imports DEEPEX2014.MOD_UtilityDamageClassification
+
+''' <summary>
+''' The flat-roofed horseshoe the tunnel dialog builds on OK, the load combination boxes read back
+''' into the case, the joint rotation unit switch, and the utility section showing the last HDPE
+''' material.
+''' </summary>
+Public Class TunnelAndUtilityDialogTests
+
+    <Fact>
+    Public Sub TunnelDialogOkGivesAFlatRoofedHorseshoeAFiniteOutline()
+        Dim start As New FormHandlersTests()
+        Dim L As New List(Of MOD_Tunnels.TunnelSection) From {
+            New MOD_Tunnels.TunnelSection(False) With {.SHAPE_TYPE = MOD_Tunnels.TunnelSection.SHAPE_HORSESHOE, .Name = "T", .b = 6, .H = 4, .r = 0}}
+        FormHandlersTests.OpenDialog("FRM_TunnelSec",
+            Sub(f)
+                ' the render timer is never stopped by the form and would tick on after it closes
+                CType(FormHandlersTests.M(f, "RenderTimer"), Timer).Stop()
+                FormHandlersTests.Click(FormHandlersTests.M(f, "BTNOk"))
+            End Sub, L, -1)
+        For Each n In L(0).GenericSection.ControlableSegmentsEx(0).actualsegment.n
+            Assert.False(Double.IsNaN(n.y) Or Double.IsInfinity(n.x) Or Double.IsInfinity(n.y))
+            Assert.InRange(n.y, 0, 4)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub LoadCombinationOkStoresTheEditedSlopeMinimumAndRecommendations()
+        Dim start As New FormHandlersTests()
+        Dim s As New MOD_SoilCodes.SoilCodeCase
+        Dim want As Boolean = Not s.HasFSrecommendations
+        FormHandlersTests.OpenDialog("FRM_UserLoadComb",
+            Sub(f)
+                FormHandlersTests.M(f, "TXT_FS_SlopeMinRequired_2Temporary").Text = "1.7"
+                CType(FormHandlersTests.M(f, "CHK_HasFSrecommendations"), CheckBox).Checked = want
+                FormHandlersTests.Click(FormHandlersTests.M(f, "BTNOk"))
+            End Sub, s)
+        Assert.Equal(1.7, s.FS_SlopeMinRequired_2Temporary)
+        Assert.Equal(want, s.HasFSrecommendations)
+    End Sub
+
+    <Fact>
+    Public Sub JointRotationKeepsItsValueWhenTheUnitIsSwitched()
+        Dim start As New FormHandlersTests()
+        Dim UD As New UtilityDamageClassification(False)
+        Dim P As New UtilityDamageProfile
+        P.Sets.Add(New UtilityDamageProfileSet With {.CAT = 1})
+        P.Sets(0).JointRotation.ValMax = 0.02
+        UD.PROFS.Add(P)
+        Dim a As Object() = {UD}
+        FormHandlersTests.OpenDialog("FRM_UtilityDamageClassification",
+            Sub(f)
+                CType(FormHandlersTests.M(f, "CHK_DEG"), CheckBox).Checked = False
+                FormHandlersTests.Enter(FormHandlersTests.M(f, "DGV"), "")
+                FormHandlersTests.Click(FormHandlersTests.M(f, "BTNOk"))
+            End Sub, a)
+        Assert.Equal(0.02, CType(a(0), UtilityDamageClassification).PROFS(0).Sets(0).JointRotation.ValMax, 5)
+    End Sub
+
+    <Fact>
+    Public Sub UtilitySectionOpensOnTheLastHdpeMaterial()
+        Dim start As New FormHandlersTests()
+        Dim M = MOD_3D_Project.Project3D.HPDE_Materials
+        If M.Count = 0 Then M.Add(New MOD_HDPE_MATERIALS.HDPE_Material With {.NAME = "PE", .TAG = "PE1"})
+        Dim L As New List(Of MOD_UtilitySection.UtilitySection) From {
+            New MOD_UtilitySection.UtilitySection(False) With {.TYPE = 1, .MATERIAL_NAME = M.Last.TAG}}
+        L(0).BM.Name = "Pipe"
+        FormHandlersTests.OpenDialog("FRM_UtilitySections",
+            Sub(f)
+                Assert.Equal(M.Last.NAME, CType(FormHandlersTests.M(f, "CBX_HDPE_MAT"), ComboBox).Text)
+                Assert.True(CType(FormHandlersTests.M(f, "PAN_HDPE"), Control).Visible)
+            End Sub, L)
+    End Sub
+End Class

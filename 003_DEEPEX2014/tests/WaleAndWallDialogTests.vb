@@ -1,0 +1,57 @@
+Imports DEEPEX2014
+
+''' <summary>
+''' The wale section and wale support dialogs, and the wall dialog's spacing and thread reduction
+''' boxes.
+''' </summary>
+Public Class WaleAndWallDialogTests
+
+    <Fact>
+    Public Sub WaleSectionsDeletingTheFirstSectionTwiceDoesNotThrow()
+        Dim start As New FormHandlersTests()
+        Dim W = MOD_3D_Project.Project3D.WaleSections
+        W.Add(W(0).Clone)
+        W.Add(W(0).Clone)
+        FormHandlersTests.OpenDialog("FRM_WaleSections",
+            Sub(f)
+                Dim L = CType(FormHandlersTests.M(f, "LST_Wales"), ListBox)
+                L.SelectedIndex = 0
+                FormHandlersTests.Click(FormHandlersTests.M(f, "RBTN_Delete1"))
+                FormHandlersTests.Click(FormHandlersTests.M(f, "RBTN_Delete1"))
+                Assert.Equal(1, L.Items.Count)
+            End Sub, 0)
+    End Sub
+
+    <Fact>
+    Public Sub WaleSupportTickingHydraulicWithoutHydraulicWalersDoesNotThrow()
+        Dim start As New FormHandlersTests()
+        Assert.Empty(MOD_3D_Project.Project3D.HydraulicWalers)
+        FormHandlersTests.OpenDialog("FRM_WaleSupport",
+            Sub(f)
+                FormHandlersTests.Click(FormHandlersTests.M(f, "CHK_UseHydraulic"))
+                Assert.True(CType(FormHandlersTests.M(f, "CHK_UseHydraulic"), CheckBox).Checked)
+                Assert.False(CBool(FormHandlersTests.M(f, "IsUpdating")))
+            End Sub, 0)
+    End Sub
+
+    <Fact>
+    Public Sub WallWaterSpacingWithTextIsRefused()
+        Dim start As New FormHandlersTests()
+        FormHandlersTests.OpenDialog("FRM_Wall",
+            Sub(f)
+                Assert.False(FormHandlersTests.Enter(FormHandlersTests.M(f, "TXT_Swater"), "abc"))
+            End Sub, False, 0, False, True)
+    End Sub
+
+    <Fact>
+    Public Sub WallThreadReductionAbove100IsRefused()
+        Dim start As New FormHandlersTests()
+        FormHandlersTests.OpenDialog("FRM_Wall",
+            Sub(f)
+                Dim W = FormHandlersTests.M(f, "MyW1")(CInt(FormHandlersTests.M(f, "nLST")))
+                Dim before As Double = W.ThreadReduce
+                Assert.False(FormHandlersTests.Enter(FormHandlersTests.M(f, "TXT_ThreadReduce"), "150"))
+                Assert.Equal(before, CDbl(W.ThreadReduce))
+            End Sub, False, 0, False, True)
+    End Sub
+End Class

@@ -1,0 +1,71 @@
+Imports DEEPEX2014
+
+''' <summary>
+''' The wall section and lining dialogs that took a bad value or lost a name, and the FE soil form
+''' that read a decimal comma as a thousands separator.
+''' </summary>
+Public Class WallSectionAndLiningDialogTests
+
+    <Fact>
+    Public Sub WaterSpacingWithTextIsRefusedAndConcreteEffectAbove100Too()
+        Dim start As New FormHandlersTests()
+        FormHandlersTests.OpenDialog("FRM_linings",
+            Sub(f)
+                Assert.False(FormHandlersTests.Enter(FormHandlersTests.M(f, "TXT_Swater"), "abc"))
+                Assert.False(FormHandlersTests.Enter(FormHandlersTests.M(f, "TXT_ConcIeffect"), "150"))
+            End Sub, False, 0, False)
+    End Sub
+
+    <Fact>
+    Public Sub TeeFlangeThickerThanTheDepthRaisesTheDepthItKeeps()
+        Dim start As New FormHandlersTests()
+        FormHandlersTests.OpenDialog("FRM_linings",
+            Sub(f)
+                Dim D = FormHandlersTests.M(f, "MyW1")(CInt(FormHandlersTests.M(f, "nLST"))).Diaphragm(0)
+                D.Type = ConcSecType.Tee
+                Assert.True(FormHandlersTests.Enter(FormHandlersTests.M(f, "TXT_tf"), CStr(D.H + 1)))
+                Assert.True(D.H > D.Tf, D.H & " <= " & D.Tf)
+            End Sub, False, 0, False)
+    End Sub
+
+    <Fact>
+    Public Sub LiningTypeChangeKeepsTheNameAndTheSectionPages()
+        Dim start As New FormHandlersTests()
+        Dim T = GetType(DeepMainElegant).Assembly.GetType("DEEPEX2014.FRM_liningSections")
+        Dim F2 As Form = Activator.CreateInstance(T, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance, Nothing, {0}, Nothing)
+        F2.Show()
+        Try
+            Dim M = Function(n As String) FormHandlersTests.M(F2, n)
+            Dim G = M("GAL_Linings"), i As Integer = M("LST").SelectedIndex
+            Assert.True(FormHandlersTests.Enter(M("TXT_Name"), "Crown"))
+            G.SelectedItem = G.Items(5)
+            Assert.Equal("Crown", CStr(M("liningstemp")(i).name))
+            ' the corrugated sheet keeps only its page; any other type brings all pages back
+            Dim pages As Integer = M("TABCL_sections").TabPages.Count
+            G.SelectedItem = G.Items(9)
+            G.SelectedItem = G.Items(0)
+            Assert.Equal(pages, CInt(M("TABCL_sections").TabPages.Count))
+        Finally
+            F2.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TailingsValueWithDecimalCommaIsReadAsTyped()
+        Dim start As New FormHandlersTests()
+        Dim soils = FormHandlersTests.M(New SoilData(0, 1, False), "MySoils")
+        FormHandlersTests.OpenDialog("FRM_femSoilMaterials",
+            Sub(f)
+                Dim was = Threading.Thread.CurrentThread.CurrentCulture
+                Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("it-IT")
+                Try
+                    Dim s = soils(1)
+                    FormHandlersTests.M(f, "TXT_Lamda_CSL").Text = "0,05"
+                    f.GetType.GetMethod("LoadTailingsParametersFromForm").Invoke(f, {s})
+                    Assert.Equal(0.05, CDbl(s.TailingValues.lambda), 9)
+                Finally
+                    Threading.Thread.CurrentThread.CurrentCulture = was
+                End Try
+            End Sub, 1, soils, MOD_3D_Project.Project3D.DesignSections(0))
+    End Sub
+End Class
