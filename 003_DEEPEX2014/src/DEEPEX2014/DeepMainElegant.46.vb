@@ -250,7 +250,7 @@ Partial Class DeepMainElegant
     ''' handler calls DoEvents, which can run timer ticks while work is under way.
     ''' </summary>
     Private Sub autosaveTimer_Tick(sender As Object, e As EventArgs) Handles autosaveTimer.Tick
-        Dim NTNT As Integer
+        Dim intervalMs As Integer
 
         If AutoSave Then
 
@@ -259,13 +259,13 @@ Partial Class DeepMainElegant
             SaveProject()
 
             autosaveTimer.Enabled = True
-            NTNT = AutoSaveTime * 60 * 1000
+            intervalMs = AutoSaveTime * 60 * 1000
 
             ' AutoSaveTime is in minutes, and the interval is never below five minutes: 10 gives
             ' 600000 ms, while 2 gives 120000, which is raised to 300000. The new interval takes
             ' effect only after the first tick. With AutoSave off, the timer keeps ticking but
             ' nothing is saved.
-            autosaveTimer.Interval = Math.Max(300000, NTNT)
+            autosaveTimer.Interval = Math.Max(300000, intervalMs)
 
         End If
 
