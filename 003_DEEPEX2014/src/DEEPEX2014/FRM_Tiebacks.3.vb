@@ -25,8 +25,8 @@ Partial Public Class FRM_Tiebacks
         ' Any failure in the conversion or the store is swallowed, and the stored Cmult keeps its
         ' previous value.
         Try
-            Dim Vxxxxx As Double = CDbl(sender.Text)
-            MyTB1(i).Cmult = Vxxxxx
+            Dim enteredValue As Double = CDbl(sender.Text)
+            MyTB1(i).Cmult = enteredValue
         Catch ex As Exception
             'To nothing
         End Try
@@ -73,8 +73,8 @@ Partial Public Class FRM_Tiebacks
         Dim i As Integer = LST_Tiebacks.SelectedIndex
 
         Try
-            Dim Vxxxxx As Double = CDbl(sender.Text)
-            MyTB1(i).Clim1 = Vxxxxx
+            Dim enteredValue As Double = CDbl(sender.Text)
+            MyTB1(i).Clim1 = enteredValue
         Catch ex As Exception
             'To nothing
         End Try
@@ -115,8 +115,8 @@ Partial Public Class FRM_Tiebacks
         Dim i As Integer = LST_Tiebacks.SelectedIndex
 
         Try
-            Dim Vxxxxx As Double = CDbl(sender.Text)
-            MyTB1(i).Clim2 = Vxxxxx
+            Dim enteredValue As Double = CDbl(sender.Text)
+            MyTB1(i).Clim2 = enteredValue
         Catch ex As Exception
             'To nothing
         End Try
