@@ -310,28 +310,28 @@ Partial Public Class FRM_Soil_Reinforcement
             Next
             CorrelationValuePicker1.clearCurves()
             If IncludePulloutRes Then
-                Dim jj As New GraphCurve("Pullout Resistance at node", Color.Red, MyD, sFu)
-                jj.Symbol = ZedGraph.SymbolType.Diamond
-                jj.Width = 2.0F
-                CorrelationValuePicker1.addCurve(jj, True)
+                Dim pulloutResCurve As New GraphCurve("Pullout Resistance at node", Color.Red, MyD, sFu)
+                pulloutResCurve.Symbol = ZedGraph.SymbolType.Diamond
+                pulloutResCurve.Width = 2.0F
+                CorrelationValuePicker1.addCurve(pulloutResCurve, True)
             End If
             If IncludeVerticalEfStress Then
-                Dim kk As New GraphCurve("Vertical Effective Stress", Color.Black, MyD, Sv)
-                kk.Symbol = ZedGraph.SymbolType.Diamond
-                kk.Width = 2.0F
-                CorrelationValuePicker1.addCurve(kk, True)
+                Dim verticalStressCurve As New GraphCurve("Vertical Effective Stress", Color.Black, MyD, Sv)
+                verticalStressCurve.Symbol = ZedGraph.SymbolType.Diamond
+                verticalStressCurve.Width = 2.0F
+                CorrelationValuePicker1.addCurve(verticalStressCurve, True)
             End If
             If IncludePulloutStress Then
-                Dim jjjj As New GraphCurve("Pullout Stress", Color.Gray, MyD, q)
-                jjjj.Symbol = ZedGraph.SymbolType.Diamond
-                jjjj.Width = 2.0F
-                CorrelationValuePicker1.addCurve(jjjj, True)
+                Dim pulloutStressCurve As New GraphCurve("Pullout Stress", Color.Gray, MyD, q)
+                pulloutStressCurve.Symbol = ZedGraph.SymbolType.Diamond
+                pulloutStressCurve.Width = 2.0F
+                CorrelationValuePicker1.addCurve(pulloutStressCurve, True)
             End If
             If IncludeFstar Then
-                Dim jjjjj As New GraphCurve("Pullout Resistance Factor F*", Color.Blue, MyD, Fstar)
-                jjjjj.Symbol = ZedGraph.SymbolType.Diamond
-                jjjjj.Width = 2.0F
-                CorrelationValuePicker1.addCurve(jjjjj, True)
+                Dim fstarCurve As New GraphCurve("Pullout Resistance Factor F*", Color.Blue, MyD, Fstar)
+                fstarCurve.Symbol = ZedGraph.SymbolType.Diamond
+                fstarCurve.Width = 2.0F
+                CorrelationValuePicker1.addCurve(fstarCurve, True)
             End If
             CorrelationValuePicker1.showSelectorOnly(True)
             CorrelationValuePicker1.CurveSelectorVisible = True
