@@ -231,12 +231,12 @@ Public Class FRM_TopoPointReportInstance
 
         Try
             Dim fnm As String
-            Dim fnmv As String
+            Dim imageName As String
             Dim i As Integer = q.LastIndexOf("\")
             ' For "C:\img\a.jpg" this gives "a.jpg"; with no backslash i is -1 and the whole
             ' string is kept.
-            fnmv = q.Substring(i + 1, q.Length - i - 1)
-            fnm = MOD_InclinoViewer.MySite.MyFileDir & "\_TOPOTEMPLATES\" & fnmv
+            imageName = q.Substring(i + 1, q.Length - i - 1)
+            fnm = MOD_InclinoViewer.MySite.MyFileDir & "\_TOPOTEMPLATES\" & imageName
             If My.Computer.FileSystem.DirectoryExists(MOD_InclinoViewer.MySite.MyFileDir & "\_TOPOTEMPLATES\") = False Then
                 My.Computer.FileSystem.CreateDirectory(MOD_InclinoViewer.MySite.MyFileDir & "\_TOPOTEMPLATES\")
             End If
@@ -247,9 +247,9 @@ Public Class FRM_TopoPointReportInstance
                 My.Computer.FileSystem.CopyFile(q, fnm)
             End If
 
-            LST_Images.Items.Add(fnmv)
+            LST_Images.Items.Add(imageName)
             ' Only the file name is stored; it is found in the project's _TOPOTEMPLATES folder.
-            MyL(h).ImagePathList.Add(fnmv)
+            MyL(h).ImagePathList.Add(imageName)
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation)
