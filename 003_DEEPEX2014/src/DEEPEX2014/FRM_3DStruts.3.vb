@@ -37,7 +37,7 @@ Partial Public Class FRM_3DStruts
         Dim IX As Integer = CBX_WS2.SelectedIndex
         Dim n1 As Integer, n2 As Integer
 
-        Dim Snn1 As String
+        Dim nodeName As String
 
         ' The list is rebuilt so index 0 is always the segment's N1 end and index 1 its N2 end.
         ' The endpoint handlers and Get_Strut depend on this mapping.
@@ -46,16 +46,16 @@ Partial Public Class FRM_3DStruts
             If Not (IX < 0) Then
                 n1 = Project3D.WaleSegments(IX).N1
             End If
-            Snn1 = Project3D.NODES(n1).Name
+            nodeName = Project3D.NODES(n1).Name
 
-            CBX_WS2_N.Items.Add(Snn1)
+            CBX_WS2_N.Items.Add(nodeName)
 
             If Not (IX < 0) Then
                 n2 = Project3D.WaleSegments(IX).N2
             End If
-            Snn1 = Project3D.NODES(n2).Name
+            nodeName = Project3D.NODES(n2).Name
 
-            CBX_WS2_N.Items.Add(Snn1)
+            CBX_WS2_N.Items.Add(nodeName)
 
             Dim i As Integer
             i = LST_Struts.SelectedIndex
