@@ -54,7 +54,7 @@ Partial Public Class FRM_linings
                         Tempd = 0
                         DGV_MultipleReinforcement.Item(2, r).Value = 0
                     End If
-                    MyW1(c).Diaphragm(r).RStop(0).N = CDbl(Tempd)
+                    MyW1(c).Diaphragm(r).RStop(0).N = Tempd
                     MyW1(c).Diaphragm(r).RStop(0).Ast = Round(MyW1(c).Diaphragm(r).RStop(0).R.Ast * MyW1(c).Diaphragm(r).RStop(0).N, Project3D.GeneralInfo.RoundA)
                     DGV_MultipleReinforcement.Item(3, r).Value = MyW1(c).Diaphragm(r).RStop(0).Ast
                 ' An area typed here replaces the computed one. A later edit of bar name or count
@@ -82,7 +82,7 @@ Partial Public Class FRM_linings
                         Tempd = 0
                         DGV_MultipleReinforcement.Item(6, r).Value = 0
                     End If
-                    MyW1(c).Diaphragm(r).RSbot(0).N = CDbl(Tempd)
+                    MyW1(c).Diaphragm(r).RSbot(0).N = Tempd
                     MyW1(c).Diaphragm(r).RSbot(0).Ast = Round(MyW1(c).Diaphragm(r).RSbot(0).R.Ast * MyW1(c).Diaphragm(r).RSbot(0).N, Project3D.GeneralInfo.RoundA)
                     DGV_MultipleReinforcement.Item(7, r).Value = MyW1(c).Diaphragm(r).RSbot(0).Ast
                 Case 7
