@@ -239,7 +239,7 @@ L0:
     Private Sub RB_Type_Box_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RB_Type_Box.Click
         On Error GoTo L0
         Dim SL As Integer
-        SL = CType(LST_Wales.SelectedIndex, Integer)
+        SL = LST_Wales.SelectedIndex
 
 
         If (RB_Type_Box.Checked() = True) Then
@@ -255,7 +255,7 @@ L0:
     Private Sub RB_Type_Circular_Click(sender As Object, e As EventArgs) Handles RB_Type_Circular.Click
         On Error GoTo L0
         Dim SL As Integer
-        SL = CType(LST_Wales.SelectedIndex, Integer)
+        SL = LST_Wales.SelectedIndex
 
         If (RB_Type_Circular.Checked() = True) Then
             WS(SL).Type = 1
@@ -266,7 +266,7 @@ L0:
     Private Sub RB_Type_CircularFull_Click(sender As Object, e As EventArgs) Handles RB_Type_Circular_FULL.Click
         On Error GoTo L0
         Dim SL As Integer
-        SL = CType(LST_Wales.SelectedIndex, Integer)
+        SL = LST_Wales.SelectedIndex
 
         If (RB_Type_Circular_FULL.Checked() = True) Then
             WS(SL).Type = 2
@@ -352,8 +352,8 @@ L0:
 
         Dim SL As Integer
         Dim Val As Integer
-        SL = CType(LST_Wales.SelectedIndex, Integer)
-        Val = CType(CBX_Section.SelectedIndex, Integer)
+        SL = LST_Wales.SelectedIndex
+        Val = CBX_Section.SelectedIndex
         ' SectionIndex is a position in whichever list the combo currently holds, hydraulic walers
         ' or wale sections.
         WS(SL).SectionIndex = Val
@@ -377,7 +377,7 @@ L0:
       Handles TXT_L.Validated
         ErrorProvider1.SetError(CType(sender, Control), "")
         Dim s As String = CType(sender.text, String)
-        Dim I As Integer = CType(LST_Wales.SelectedIndex, Integer)
+        Dim I As Integer = LST_Wales.SelectedIndex
         Try
             ' If CDbl fails, the value in WS stays unchanged and no error is shown. Validating is
             ' the only check the user sees.
@@ -390,7 +390,7 @@ L0:
        Handles TXT_B.Validated
         ErrorProvider1.SetError(CType(sender, Control), "")
         Dim s As String = CType(sender.text, String)
-        Dim I As Integer = CType(LST_Wales.SelectedIndex, Integer)
+        Dim I As Integer = LST_Wales.SelectedIndex
         Try
             WS(I).B = CDbl(s)
         Catch ex As Exception
@@ -401,7 +401,7 @@ L0:
     Handles TXT_R.Validated
         ErrorProvider1.SetError(CType(sender, Control), "")
         Dim s As String = CType(sender.text, String)
-        Dim I As Integer = CType(LST_Wales.SelectedIndex, Integer)
+        Dim I As Integer = LST_Wales.SelectedIndex
         Try
             WS(I).R = CDbl(s)
         Catch ex As Exception
@@ -412,7 +412,7 @@ L0:
    Handles TXT_Lv.Validated
         ErrorProvider1.SetError(CType(sender, Control), "")
         Dim s As String = CType(sender.text, String)
-        Dim I As Integer = CType(LST_Wales.SelectedIndex, Integer)
+        Dim I As Integer = LST_Wales.SelectedIndex
         Try
             WS(I).Lv = CDbl(s)
         Catch ex As Exception
@@ -422,7 +422,7 @@ L0:
     Private Sub RB_Type0_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RB_Rtype_0.Click
         On Error GoTo L0
         Dim SL As Integer
-        SL = CType(LST_Wales.SelectedIndex, Integer)
+        SL = LST_Wales.SelectedIndex
 
         If (RB_Rtype_0.Checked() = True) Then
             WS(SL).RadiusType = 0
@@ -433,7 +433,7 @@ L0:
     Private Sub RB_Type1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RB_Rtype_1.Click
         On Error GoTo L0
         Dim SL As Integer
-        SL = CType(LST_Wales.SelectedIndex, Integer)
+        SL = LST_Wales.SelectedIndex
 
         If (RB_Rtype_1.Checked() = True) Then
             WS(SL).RadiusType = 1
@@ -446,8 +446,8 @@ L0:
         On Error GoTo L0
         Dim SL As Integer
         Dim Val As Integer
-        SL = CType(LST_Wales.SelectedIndex, Integer)
-        Val = CType(CBX_BendingType.SelectedIndex, Integer)
+        SL = LST_Wales.SelectedIndex
+        Val = CBX_BendingType.SelectedIndex
         WS(SL).BendingType = CInt(Val)
 L0:
     End Sub
@@ -472,7 +472,7 @@ L0:
       Handles TXT_eccPercent.Validated
         ErrorProvider1.SetError(CType(sender, Control), "")
         Dim s As String = CType(sender.text, String)
-        Dim I As Integer = CType(LST_Wales.SelectedIndex, Integer)
+        Dim I As Integer = LST_Wales.SelectedIndex
         Try
             WS(I).eccPercent = CDbl(s)
             ' The percentage is clamped to 0–100 and written back, so 150 shows as 100.
@@ -504,7 +504,7 @@ L0:
       Handles TXT_eccMin.Validated
         ErrorProvider1.SetError(CType(sender, Control), "")
         Dim s As String = CType(sender.text, String)
-        Dim I As Integer = CType(LST_Wales.SelectedIndex, Integer)
+        Dim I As Integer = LST_Wales.SelectedIndex
         Try
             WS(I).eccMin = CDbl(s)
             ' Only the lower bound is clamped here. The upper bound comes from Validating.
@@ -536,7 +536,7 @@ L0:
      Handles TXT_StiffModifyConc.Validated
         ErrorProvider1.SetError(CType(sender, Control), "")
         Dim s As String = CType(sender.text, String)
-        Dim I As Integer = CType(LST_Wales.SelectedIndex, Integer)
+        Dim I As Integer = LST_Wales.SelectedIndex
         Try
             WS(I).StiffModifyConc = CDbl(s)
             WS(I).StiffModifyConc = Math.Max(WS(I).StiffModifyConc, 0)
@@ -551,7 +551,7 @@ L0:
      Handles TXT_StiffModifySteel.Validated
         ErrorProvider1.SetError(CType(sender, Control), "")
         Dim s As String = CType(sender.text, String)
-        Dim I As Integer = CType(LST_Wales.SelectedIndex, Integer)
+        Dim I As Integer = LST_Wales.SelectedIndex
         Try
             WS(I).StiffModifySteel = CDbl(s)
             WS(I).StiffModifySteel = Math.Max(WS(I).StiffModifySteel, 0)
