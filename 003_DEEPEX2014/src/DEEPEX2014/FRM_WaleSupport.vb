@@ -448,7 +448,7 @@ L0:
         Dim Val As Integer
         SL = LST_Wales.SelectedIndex
         Val = CBX_BendingType.SelectedIndex
-        WS(SL).BendingType = CInt(Val)
+        WS(SL).BendingType = Val
 L0:
     End Sub
 
