@@ -148,8 +148,8 @@ Namespace DEEPEX2014
 			' Edge i runs from node i to node upperNode(i): edges 0-2, 1-0 and 2-1. The Traction
 			' column layout below depends on which edge matched.
 			Dim upperNode = {2, 0, 1}
-			Dim x, y As Double
-			Dim xn1, xn2 As Double
+			Dim x1, x2 As Double
+			Dim y1, y2 As Double
 			Dim slopeL, intersetionL As Double
 			Dim w1, w2 As Double
 			Dim segLength As Double = Math.Sqrt((xf - xi) ^ 2 + (yf - yi) ^ 2)
@@ -159,26 +159,26 @@ Namespace DEEPEX2014
 			Dim addsegList As New List(Of MeshSegment)
 			For n As Integer = 0 To trianglelist.Count - 1
 				For i As Integer = 0 To 2
-					x = trianglelist(n).getNode(i).X
-					' Here x and y both hold X coordinates of the edge's two nodes, while xn1 and
-					' xn2 hold their Y coordinates.
-					y = trianglelist(n).getNode(upperNode(i)).X
-					xn1 = trianglelist(n).getNode(i).Y
-					xn2 = trianglelist(n).getNode(upperNode(i)).Y
-					slopeL = (xn2 - xn1) / (y - x)
-					intersetionL = xn1 - (xn2 - xn1) / (y - x) * x
+					x1 = trianglelist(n).getNode(i).X
+					' Here x1 and x2 hold the X coordinates of the edge's two nodes, while y1 and
+					' y2 hold their Y coordinates.
+					x2 = trianglelist(n).getNode(upperNode(i)).X
+					y1 = trianglelist(n).getNode(i).Y
+					y2 = trianglelist(n).getNode(upperNode(i)).Y
+					slopeL = (y2 - y1) / (x2 - x1)
+					intersetionL = y1 - (y2 - y1) / (x2 - x1) * x1
 					' Keeps edges lying on the load line. A vertical edge gives an infinite or NaN
 					' slope, so the test fails and it is skipped.
 					If Math.Abs(slopeL - slope) <= 0.00001 And Math.Abs(intersetionL - intersetion) <= 0.00001 Then
-						Dim xmin0 = Math.Min(x, y)
-						If xmin0 - Math.Min(xi, xf) >= -0.00001 And Math.Max(x, y) - Math.Max(xi, xf) <= 0.00001 Then
-							Dim ymin0 = Math.Min(xn1, xn2)
-							If ymin0 - Math.Min(yi, yf) >= -0.00001 And Math.Max(xn1, xn2) - Math.Max(yi, yf) <= 0.00001 Then
+						Dim xmin0 = Math.Min(x1, x2)
+						If xmin0 - Math.Min(xi, xf) >= -0.00001 And Math.Max(x1, x2) - Math.Max(xi, xf) <= 0.00001 Then
+							Dim ymin0 = Math.Min(y1, y2)
+							If ymin0 - Math.Min(yi, yf) >= -0.00001 And Math.Max(y1, y2) - Math.Max(yi, yf) <= 0.00001 Then
 								' An edge shared by two triangles is loaded only once. Exit For
 								' limits each triangle to one loaded edge.
-								If checkreoccurance(x, xn1, y, xn2, addsegList) Then
-									w1 = Math.Sqrt((x - xi) ^ 2 + (xn1 - yi) ^ 2)
-									w2 = Math.Sqrt((y - xi) ^ 2 + (xn2 - yi) ^ 2)
+								If checkreoccurance(x1, y1, x2, y2, addsegList) Then
+									w1 = Math.Sqrt((x1 - xi) ^ 2 + (y1 - yi) ^ 2)
+									w2 = Math.Sqrt((x2 - xi) ^ 2 + (y2 - yi) ^ 2)
 									' Equal end values give a uniform pressure. They are written
 									' negated, and the shear terms stay zero.
 									w1x = factor * qz
@@ -193,7 +193,7 @@ Namespace DEEPEX2014
 									Else
 										outputFile.WriteLine("Traction " & n + 1 & " 0 0 0 0 " & w2y & " " & w1y & " 0 0 0 0 " & -w2x & " " & -w1x)
 									End If
-									addsegList.Add(New MeshSegment(New MeshNode(0, x, xn1, 0), New MeshNode(0, y, xn2, 0)))
+									addsegList.Add(New MeshSegment(New MeshNode(0, x1, y1, 0), New MeshNode(0, x2, y2, 0)))
 
 									Exit For
 								End If
