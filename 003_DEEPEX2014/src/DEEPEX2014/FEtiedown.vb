@@ -283,17 +283,17 @@ Friend Class FEtiedown
     End Function
     '##################################################################################################
     Public Sub SortByHeightWithId(ByRef vertexlist As List(Of FENode))
-        Dim x As Double 'sorting variable
+        Dim rowheight As Double 'sorting variable
         Dim i As Integer 'sorting variable
         Dim j As Integer 'sorting variable
         Dim k As Integer 'sorting variable
         For i = 1 To vertexlist.Count - 1
-            x = vertexlist(i).y
+            rowheight = vertexlist(i).y
             k = vertexlist(i).id
-            Dim t = vertexlist(i).x
+            Dim rowx = vertexlist(i).x
             j = i - 1
             While j >= 0
-                If vertexlist(j).y < x Then
+                If vertexlist(j).y < rowheight Then
                 Else
                     Exit While
                 End If
@@ -302,8 +302,8 @@ Friend Class FEtiedown
                 vertexlist(j + 1).x = vertexlist(j).x
                 j = j - 1
             End While
-            vertexlist(j + 1).y = x
-            vertexlist(j + 1).x = t
+            vertexlist(j + 1).y = rowheight
+            vertexlist(j + 1).x = rowx
             vertexlist(j + 1).id = k
         Next
     End Sub
