@@ -91,28 +91,24 @@ Public Class FEbeamEuler3D
     ''' from the node i value under the load gw * n2(2). The result is returned boxed as Object.
     ''' </summary>
     Public Function getQ2(ByRef L As Double, ByRef n2 As Double()) As Object
-        Dim res As Double = Q2(0) + gw * n2(2) * L
-        Return res
+        Return Q2(0) + gw * n2(2) * L
     End Function
     ''' <summary>
     ''' Moment at distance L from node i, found by integrating the shear: M3(0) + Q2(0) * L + w *
     ''' L^2 / 2. Example: M3(0) = 0, Q2(0) = -30, w = 10, L = 3 gives -90 + 45 = -45.
     ''' </summary>
     Public Function getM3(ByRef L As Double, ByRef n2 As Double()) As Object
-        Dim res As Double = M3(0) + Q2(0) * L + gw * n2(2) * L ^ 2 / 2
-        Return res
+        Return M3(0) + Q2(0) * L + gw * n2(2) * L ^ 2 / 2
     End Function
     Public Function getQ3(ByRef L As Double, ByRef n3 As Double()) As Object
-        Dim res As Double = Q3(0) + gw * n3(2) * L
-        Return res
+        Return Q3(0) + gw * n3(2) * L
     End Function
 
     ''' <summary>
     ''' M2 at node i enters with the opposite sign, so getM2(0, n3) returns -M2(0).
     ''' </summary>
     Public Function getM2(ByRef L As Double, ByRef n3 As Double()) As Object
-        Dim res As Double = -M2(0) + Q3(0) * L + gw * n3(2) * L ^ 2 / 2
-        Return res
+        Return -M2(0) + Q3(0) * L + gw * n3(2) * L ^ 2 / 2
     End Function
     Public Function getQ2max(ByRef n2 As Double()) As Object
         Dim L As Double = Math.Sqrt((nodei.x - nodej.x) ^ 2 + (nodei.y - nodej.y) ^ 2 + (nodei.z - nodej.z) ^ 2)
