@@ -226,8 +226,7 @@ Partial Public Class FRM_BreakwaterWizard
         If S > 0 Then
             Return SoilStartIndex + S - 1
         End If
-        Dim ll As Integer = Math.Max(ArmorType, 1) - 1
-        Return ll
+        Return Math.Max(ArmorType, 1) - 1
     End Function
     ''' <summary>
     ''' Inverse of SelectCBXSoilMaterialBreakwater: combo index 7 gives soil index 2. Fixed entries
