@@ -238,8 +238,7 @@ Partial Public Class FRM_BreakwaterWizard
         If L < SoilStartIndex Then
             Return -1
         Else
-            Dim S As Integer = L - SoilStartIndex + 1
-            Return S
+            Return L - SoilStartIndex + 1
         End If
     End Function
 
