@@ -54,8 +54,7 @@ Public Class ColorGradient
             Dim G As Single = minG + ((maxG - minG) * Multiplier)
             Dim B As Single = minB + ((maxB - minB) * Multiplier)
             Dim A As Single = minA + ((maxA - minA) * Multiplier)
-            Dim NewColor As Color = System.Drawing.Color.FromArgb(CInt(A), CInt(R), CInt(G), CInt(B))
-            Return NewColor
+            Return System.Drawing.Color.FromArgb(CInt(A), CInt(R), CInt(G), CInt(B))
         Catch ex As Exception
             Beep()
         End Try
