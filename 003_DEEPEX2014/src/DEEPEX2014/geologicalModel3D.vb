@@ -645,8 +645,7 @@ Public Class geologicalModel3D
             (POINT_y - P_A1.y) * (POINT_y - P_A2.y) <= 0 And
             (POINT_x - P_B1.x) * (POINT_x - P_B2.x) <= 0 And
             (POINT_y - P_B1.y) * (POINT_y - P_B2.y) <= 0 Then
-            Dim point1 As surfacePoint = New surfacePoint(0, POINT_x, POINT_y, POINT_z)
-            Return point1
+            Return New surfacePoint(0, POINT_x, POINT_y, POINT_z)
         End If
         Return Nothing
     End Function
