@@ -282,8 +282,7 @@ Class FEsoilnail
             If Math.Round(d, 6) = Math.Round(li(i), 6) Then
                 Return Ni(i)
             ElseIf Math.Round(d, 6) > Math.Min(Math.Round(li(i), 6), Math.Round(li(i + 1), 6)) And Math.Round(d, 6) < Math.Max(Math.Round(li(i), 6), Math.Round(li(i + 1), 6)) Then
-                Dim dx = (d - li(i)) / (li(i + 1) - li(i)) * (Ni(i + 1) - Ni(i)) + Ni(i)
-                Return dx
+                Return (d - li(i)) / (li(i + 1) - li(i)) * (Ni(i + 1) - Ni(i)) + Ni(i)
             ElseIf Math.Round(d, 6) = Math.Round(li(i + 1), 6) Then
                 Return Ni(i + 1)
             End If
