@@ -324,9 +324,7 @@ Partial Public Class FRM_Settings
             Me.FontDialog1.ShowDialog()
 
             MyFontTemp = Me.FontDialog1.Font
-            Dim aaa As String = MyFontTemp.FontFamily.Name.ToString
-
-            Me.TXT_Fonts.Text = aaa
+            Me.TXT_Fonts.Text = MyFontTemp.FontFamily.Name.ToString
             ' Size is a Single converted with the current culture, so 9.75 can appear as "9,75".
             Me.CBX_FontSizeR.Text = MyFontTemp.Size
         Catch ex As Exception
