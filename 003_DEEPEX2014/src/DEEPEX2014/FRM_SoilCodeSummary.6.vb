@@ -146,8 +146,7 @@ Partial Public Class FRM_SoilCodeSummary
         Dim r As Integer = COL_UseList.Items.Count - 1
         For i = 0 To r
             If temps = COL_UseList.Items(i).ToString Then
-                Dim ii As Integer = i
-                MyComb(nD).UserCodeIndex = ii
+                MyComb(nD).UserCodeIndex = i
                 Exit For
 
             End If
