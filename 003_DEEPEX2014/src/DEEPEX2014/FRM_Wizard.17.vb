@@ -73,8 +73,7 @@ Partial Public Class FRM_Wizard
             Jfin = Math.Max(Jfin, 0)
             DS.Supports.Clear()
             ST.S.Clear()
-            Dim jt = 0
-            Jfin = jt
+            Jfin = 0
             ' Jfin is 0 here, so only stage 0 is created; the segment loop adds the rest.
             For I = 0 To Jfin
                 Dim SI As New Stage
