@@ -414,7 +414,7 @@ skipsur:
 
                     If Xcur <= P3.DesignSections(nDES).Staging(0).MyWall.X Then
 
-                        SEL_T = 7
+                        SEL_T = SEL_ITEM_GROUNDWATER
                         SEL_i = i
                         SEL_j = -1
                         PointSelectY(0) = Water_EL(StageCur, Xcur, P3.DesignSections(nDES1), tempGWTindex, Nothing)
@@ -424,7 +424,7 @@ skipsur:
 
                     Else
 
-                        SEL_T = 7
+                        SEL_T = SEL_ITEM_GROUNDWATER
                         SEL_i = i
                         SEL_j = 1
                         PointSelectY(0) = Water_EL(StageCur, Xcur, P3.DesignSections(nDES1), tempGWTindex, Nothing)
@@ -437,7 +437,7 @@ skipsur:
                 ElseIf NW = 1 Then
                     If Xcur <= P3.DesignSections(nDES).Staging(0).MyWall.X Then
 
-                        SEL_T = 7
+                        SEL_T = SEL_ITEM_GROUNDWATER
                         SEL_i = i
                         SEL_j = -1
                         PointSelectY(0) = Water_EL(StageCur, Xcur, P3.DesignSections(nDES1), tempGWTindex, Nothing)
@@ -447,7 +447,7 @@ skipsur:
 
                     ElseIf Xcur > P3.DesignSections(nDES).Staging(0).MyWall.X And Xcur <= P3.DesignSections(nDES).Staging(1).MyWall.X Then
 
-                        SEL_T = 7
+                        SEL_T = SEL_ITEM_GROUNDWATER
                         ' Between the two walls the staging index is always 0, not the detected i.
                         SEL_i = 0
                         SEL_j = 0
@@ -458,7 +458,7 @@ skipsur:
 
                     ElseIf Xcur > P3.DesignSections(nDES).Staging(1).MyWall.X Then
 
-                        SEL_T = 7
+                        SEL_T = SEL_ITEM_GROUNDWATER
                         SEL_i = i
                         SEL_j = 1
                         PointSelectY(0) = Water_EL(StageCur, Xcur, P3.DesignSections(nDES1), tempGWTindex, Nothing)
@@ -472,7 +472,7 @@ skipsur:
                     ' With more walls, only the detected staging's wall decides the side.
                     If Xcur <= P3.DesignSections(nDES).Staging(i).MyWall.X Then
 
-                        SEL_T = 7
+                        SEL_T = SEL_ITEM_GROUNDWATER
                         SEL_i = i
                         SEL_j = -1
                         PointSelectY(0) = Water_EL(StageCur, Xcur, P3.DesignSections(nDES1), tempGWTindex, Nothing)
@@ -482,7 +482,7 @@ skipsur:
 
                     ElseIf Xcur > P3.DesignSections(nDES).Staging(i).MyWall.X Then
 
-                        SEL_T = 7
+                        SEL_T = SEL_ITEM_GROUNDWATER
                         SEL_i = i
                         SEL_j = 1
                         PointSelectY(0) = Water_EL(StageCur, Xcur, P3.DesignSections(nDES1), tempGWTindex, Nothing)
