@@ -52,7 +52,7 @@ Partial Public Class FormMainNew
                         buttonPressed = MsgBox(strMessage, MsgBoxStyle.OkCancel, MyProgName & ": " & "Warning Results will be reset.")
 
                         If buttonPressed <> 1 Then
-                            SEL_T = -1
+                            SEL_T = SEL_ITEM_NOTHING
                             Object_Dragging = False
                             Exit Try
                         Else
@@ -265,7 +265,7 @@ Partial Public Class FormMainNew
 
                                 ' A connected anchor's selection is cleared here, inside the case,
                                 ' and not only by the shared cleanup.
-                                SEL_T = -1
+                                SEL_T = SEL_ITEM_NOTHING
                                 SEL_i = -1
                                 SEL_j = -1
 
@@ -489,7 +489,7 @@ Partial Public Class FormMainNew
                         DrawRoutines123()
                     End If
 
-                    SEL_T = -1
+                    SEL_T = SEL_ITEM_NOTHING
                 End If
             Catch ex As Exception
                 ' Errors are only shown to the user. The cleanup after the Try still runs.
@@ -577,7 +577,7 @@ Partial Public Class FormMainNew
                 ' Unlike the PushSelect path, results are reset here without a prompt. Stages and
                 ' links are then rechecked.
                 If bb Then
-                    SEL_T = -1
+                    SEL_T = SEL_ITEM_NOTHING
                     ResetCalculatedDesignSection(ds, False)
                     Recheck_StagesAndItems(ds, 0, Project3D)
                     ExamineAllLinks(DSpar, Project3D.DesignSections)
@@ -594,7 +594,7 @@ Partial Public Class FormMainNew
         ' here.
         If Object_Dragging Then
             SEL_i = -1
-            SEL_T = -1
+            SEL_T = SEL_ITEM_NOTHING
             Object_Dragging = False
             DrawRoutines123()
         End If

@@ -60,7 +60,7 @@ Partial Public Class FormMainNew
             End With
         End If
         ' Clearing the selection means the next water command needs a new pick.
-        SEL_T = -1
+        SEL_T = SEL_ITEM_NOTHING
         SEL_i = -1
     End Sub
 
@@ -111,7 +111,7 @@ Partial Public Class FormMainNew
                 Next
             End If
         End With
-        SEL_T = -1
+        SEL_T = SEL_ITEM_NOTHING
         SEL_i = -1
     End Sub
 
@@ -157,7 +157,7 @@ Partial Public Class FormMainNew
                 Next
             End If
         End With
-        SEL_T = -1
+        SEL_T = SEL_ITEM_NOTHING
         SEL_i = -1
     End Sub
 
@@ -204,7 +204,7 @@ Partial Public Class FormMainNew
                 Next
             End If
         End With
-        SEL_T = -1
+        SEL_T = SEL_ITEM_NOTHING
         SEL_i = -1
     End Sub
 

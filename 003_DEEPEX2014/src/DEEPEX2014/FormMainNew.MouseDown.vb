@@ -44,7 +44,7 @@ Partial Public Class FormMainNew
 
             ' The press point: Object_X/Object_Z for the PushSelect moves in Me_MouseUp,
             ' PointSelectX(0)/PointSelectY(0) and PosInit for the drag offsets in Me_MouseMove.
-            SEL_T = -1
+            SEL_T = SEL_ITEM_NOTHING
             SEL_N = -1
             SEL_i = -1
             SEL_j = -1
