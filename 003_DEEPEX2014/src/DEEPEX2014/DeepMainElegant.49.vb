@@ -474,7 +474,7 @@ PlanTabFound:
             ' import leaves the project tree unchanged.
             Dim bOKgeol = myCPT.ImportFile(Project3D.CPTlogs, Project3D.GeneralInfo)
             If bOKgeol Then
-                Dim asdf As New FRM_CPT(0)
+                Dim cptForm As New FRM_CPT(0)
                 Update_GenTree(TREE_ALL, Project3D.DesignSections, Project3D.Soils, Project3D.Borings, Project3D.Buildings, Project3D.Footings, Project3D.Tiebacks, Project3D.Struts, Project3D.Slabs, False, 1, False, Project3D)
 
             End If
@@ -521,7 +521,7 @@ PlanTabFound:
             ' If lstr itself fails, the box shows empty strings.
             sEr = lstr(5209)
             sTitle = lstr(5210)
-            Dim asdf As New FRM_CPT(0)
+            Dim cptForm As New FRM_CPT(0)
             Update_GenTree(TREE_ALL, Project3D.DesignSections, Project3D.Soils, Project3D.Borings, Project3D.Buildings, Project3D.Footings, Project3D.Tiebacks, Project3D.Struts, Project3D.Slabs, False, 1, False, Project3D)
             ' This second tree pass passes False where the import handler leaves the argument at
             ' its default.
