@@ -556,9 +556,9 @@ Partial Public Class DeepMainElegant
     Private Sub BTN_Est_FromSPT_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BTN_Est_FromSPT.Click
         Dim nds As Integer
         nds = nDesignSection
-        Dim foo As New FRM_SoilEstimateEquations(nds, False)
+        Dim estimateForm As New FRM_SoilEstimateEquations(nds, False)
         ' Views refresh only when getVals returns True.
-        If foo.getVals Then
+        If estimateForm.getVals Then
             refreshViews()
         End If
 
