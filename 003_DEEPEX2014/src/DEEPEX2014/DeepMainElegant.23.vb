@@ -199,9 +199,9 @@ QQ:   refreshViews()
       ' The backup is taken before the custom-pressure form is created.
       MyBackUp.BackUpProject(Project3D, 1, DesignSection.ListOfLinkedDS(Project3D.DesignSections, nDSparent))
 
-      Dim AAA As New FRM_CustomUpress(Project3D.DesignSections(nDesignSection).StageCur, UseRwall, nDSparent)
+      Dim customPressureForm As New FRM_CustomUpress(Project3D.DesignSections(nDesignSection).StageCur, UseRwall, nDSparent)
       Try
-         AAA.Dispose()
+         customPressureForm.Dispose()
       Catch ex As Exception
 
       End Try
