@@ -72,12 +72,12 @@ Public Class FRM_BuildingDamageCostProfiles
         xi = Me.LST.SelectedIndex
         If xi < 0 Then Exit Sub
 
-        Dim DDD As New BuildingDamageCostCategory
-        Me.L(xi).Items.Add(DDD)
+        Dim newCategory As New BuildingDamageCostCategory
+        Me.L(xi).Items.Add(newCategory)
         Me.DGV.Rows.Add()
         ' The new row is the last one, matching the category just appended.
         Dim ii As Integer = Me.L(xi).Items.Count - 1
-        UpdateDGVrow(ii, DDD, Me.DGV)
+        UpdateDGVrow(ii, newCategory, Me.DGV)
     End Sub
 
     Private Sub TXT_Name_Validated(sender As Object, e As EventArgs) Handles TXT_Name.Validated
