@@ -190,17 +190,17 @@ Public Class GeomArea
         ' Only consecutive points are joined, so the area is closed only if the last point repeats
         ' the first.
         For i As Integer = 0 To x.Count - 2
-            Dim aaa = SegmentsIntersecting(New MeshSegment(New MeshNode(0, x(i), y(i), 0), New MeshNode(0, x(i + 1), y(i + 1), 0)), New MeshSegment(New MeshNode(0, xlarge, ylarge, 0), New MeshNode(0, xo, yo, 0)))
+            Dim intersection = SegmentsIntersecting(New MeshSegment(New MeshNode(0, x(i), y(i), 0), New MeshNode(0, x(i + 1), y(i + 1), 0)), New MeshSegment(New MeshNode(0, xlarge, ylarge, 0), New MeshNode(0, xo, yo, 0)))
             ' A point on an edge, collinear or touching an end, counts as inside at once. Proper
             ' crossings are counted, and an odd total means inside.
-            If aaa(0) = 1 Then
+            If intersection(0) = 1 Then
                 If xo >= Math.Min(x(i), x(i + 1)) And xo <= Math.Max(x(i), x(i + 1)) And yo >= Math.Min(y(i), y(i + 1)) And yo <= Math.Max(y(i), y(i + 1)) Then Return True
-            ElseIf aaa(0) = 2 Then
-                If aaa.Length = 1 OrElse aaa(1) = 1 Then Return True
-                Dim k As Integer = If(aaa(2) = 1, i + 1, i)
+            ElseIf intersection(0) = 2 Then
+                If intersection.Length = 1 OrElse intersection(1) = 1 Then Return True
+                Dim k As Integer = If(intersection(2) = 1, i + 1, i)
                 If (xo - xlarge) * (y(k) - ylarge) - (yo - ylarge) * (x(k) - xlarge) > 0 Then myintercount = myintercount + 1
             Else
-                If aaa(0) = 3 Then
+                If intersection(0) = 3 Then
                     myintercount = myintercount + 1
                 End If
             End If
