@@ -486,7 +486,7 @@ AddTabs:
                 Dim n As Integer
                 Dim ii As Integer
                 Dim DS As Integer = GetMyDSparent(p.DesignSections, nSectionCur)
-                Dim iii As Integer = p.DesignSections(nSectionCur).StageCur
+                Dim curStage As Integer = p.DesignSections(nSectionCur).StageCur
 
                 ' Select deleted stage for me and my children
                 FindAllChildrenIndexes(Children, nSectionCur, p)
@@ -495,12 +495,12 @@ AddTabs:
                     For i = 0 To n
                         ii = Children(i)
                         ' Children, and the parent, are set to the stage before the clamped
-                        ' current one, never below 0. For example, iii = 2 gives 1 and iii = 0
-                        ' gives 0. The current section keeps iii. The parent is updated only when
+                        ' current one, never below 0. For example, curStage = 2 gives 1 and curStage = 0
+                        ' gives 0. The current section keeps curStage. The parent is updated only when
                         ' children were found.
-                        p.DesignSections(ii).StageCur = Math.Max(0, iii - 1)
+                        p.DesignSections(ii).StageCur = Math.Max(0, curStage - 1)
                     Next
-                    p.DesignSections(DS).StageCur = Math.Max(0, iii - 1)
+                    p.DesignSections(DS).StageCur = Math.Max(0, curStage - 1)
                 End If
                 TBC_Stages.SelectTab(p.DesignSections(nSectionCur).StageCur)
             Catch ex1 As Exception
