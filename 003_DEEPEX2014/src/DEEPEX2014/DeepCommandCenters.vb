@@ -256,7 +256,7 @@ Partial Module MOD_DeepCommandCenter
                     BWall.Staging(0).S(ns).EQ_ax = 0.14
                     BWall.Staging(0).S(ns).EQ_Use = True
 
-                    Dim SDVC As New FRM_SeismicNew(ns, False, True, BWall)
+                    Dim seismicForm As New FRM_SeismicNew(ns, False, True, BWall)
                 End If
 
             End If
