@@ -85,12 +85,12 @@ Partial Public Class DeepMainElegant
             Dim sI As Integer = SlopeStabilityStageAssumptions.GetObjectIndexFromStageNumber(project3d.DesignSections(dsm).SlopeStageAssumptions, S)
             Dim cG As Boolean = sI < 0
             If cG Then
-                Dim FSSF As New FRM_SlopeOptions(Project3D.DesignSections(dsm).SlopeSR(0), dsm)
+                Dim slopeOptionsForm As New FRM_SlopeOptions(Project3D.DesignSections(dsm).SlopeSR(0), dsm)
                 ' When the dialog returns False, Exit Sub skips the slope reset and the refresh.
-                If Not FSSF.getmyvals Then Exit Sub
+                If Not slopeOptionsForm.getmyvals Then Exit Sub
             Else
-                Dim FSSF As New FRM_SlopeOptions(Project3D.DesignSections(dsm).SlopeStageAssumptions(sI).slopeSR, dsm)
-                If Not FSSF.getmyvals Then Exit Sub
+                Dim slopeOptionsForm As New FRM_SlopeOptions(Project3D.DesignSections(dsm).SlopeStageAssumptions(sI).slopeSR, dsm)
+                If Not slopeOptionsForm.getmyvals Then Exit Sub
             End If
         Catch ex As Exception
 
