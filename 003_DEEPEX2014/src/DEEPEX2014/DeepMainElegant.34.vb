@@ -276,8 +276,8 @@ Partial Public Class DeepMainElegant
         Catch ex As Exception
             'do nothing
         End Try
-        Dim maxMinForce As New FRM_ResultDiagram(14, nDesignSection)
-        maxMinForce.Show()
+        Dim costTimeDiagram As New FRM_ResultDiagram(14, nDesignSection)
+        costTimeDiagram.Show()
     End Sub
     Private Sub RibbonButtonExcavationCost_Click(sender As Object, e As EventArgs)
         If Project3D.DesignSections(nDesignSection). _
@@ -310,8 +310,8 @@ Partial Public Class DeepMainElegant
             'do nothing
         End Try
 
-        Dim excavCost As New FRM_ResultDiagram(11, nDesignSection)
-        excavCost.Show()
+        Dim wallCostDiagram As New FRM_ResultDiagram(11, nDesignSection)
+        wallCostDiagram.Show()
     End Sub
 
     Private Sub RibbonButtonSupportCost_Click(sender As Object, e As EventArgs)
@@ -329,8 +329,8 @@ Partial Public Class DeepMainElegant
             'do nothing
         End Try
 
-        Dim excavCost As New FRM_ResultDiagram(12, nDesignSection)
-        excavCost.Show()
+        Dim supportCostDiagram As New FRM_ResultDiagram(12, nDesignSection)
+        supportCostDiagram.Show()
     End Sub
 
 
@@ -348,8 +348,8 @@ Partial Public Class DeepMainElegant
             'do nothing
         End Try
 
-        Dim excavCost As New FRM_ResultDiagram(13, nDesignSection)
-        excavCost.Show()
+        Dim dewateringCostDiagram As New FRM_ResultDiagram(13, nDesignSection)
+        dewateringCostDiagram.Show()
     End Sub
 
 
@@ -375,9 +375,9 @@ Partial Public Class DeepMainElegant
         Next i
 
         If cloughNum > 0 Then
-            Dim excavCost As New FRM_ResultDiagram_new(15, nDesignSection, Project3D.DesignSections(nDesignSection).StageCur, _
+            Dim cloughDiagram As New FRM_ResultDiagram_new(15, nDesignSection, Project3D.DesignSections(nDesignSection).StageCur, _
                                 nWINDEX)
-            excavCost.Show()
+            cloughDiagram.Show()
         Else
             Dim msgg As String = lstr(5163) & vbCrLf
             msgg = msgg & lstr(5164)
@@ -407,9 +407,9 @@ Partial Public Class DeepMainElegant
         Next i
 
         If cloughNum > 0 Then
-            Dim excavCost As New FRM_ResultDiagram_new(16, nDesignSection, Project3D.DesignSections(nDesignSection).StageCur, _
+            Dim cloughDiagram As New FRM_ResultDiagram_new(16, nDesignSection, Project3D.DesignSections(nDesignSection).StageCur, _
                                 nWINDEX)
-            excavCost.Show()
+            cloughDiagram.Show()
         Else
             Dim msgg As String = lstr(5163) & vbCrLf
             msgg = msgg & lstr(5164)
