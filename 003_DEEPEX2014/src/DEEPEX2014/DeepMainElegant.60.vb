@@ -511,7 +511,7 @@ Partial Class DeepMainElegant
     End Sub
     Private Sub BTN_ViewStatSoil_Click(sender As Object, e As EventArgs) Handles BTN_ViewStatSoil.Click
 
-        Dim victory As New FRM_StatisticalResults
+        Dim StatValForm As New FRM_StatisticalResults
 
     End Sub
     Private Sub TOG_EST_DENSITY_Click(sender As Object, e As EventArgs) Handles TOG_EST_DENSITY.Click
