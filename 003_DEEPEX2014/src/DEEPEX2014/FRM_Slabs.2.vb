@@ -47,12 +47,12 @@ Partial Public Class FRM_Slabs
                     ' Envelopes are copied only for a calculated design section; any exception
                     ' leaves this copy without them and the loop goes on.
                     If Project3D.DesignSections(nSectionCur1).IsCalculated = True Then
-                        Dim uubx As Integer = Project3D.Slabs(i).Menv.GetUpperBound(0)
+                        Dim envUpperBound As Integer = Project3D.Slabs(i).Menv.GetUpperBound(0)
                         ' Both arrays are sized from Menv's bound, so Nenv must have at least as
                         ' many entries or the copy stops at the catch.
-                        ReDim MySL1(i).Menv(uubx)
-                        ReDim MySL1(i).Nenv(uubx)
-                        For ii = 0 To uubx
+                        ReDim MySL1(i).Menv(envUpperBound)
+                        ReDim MySL1(i).Nenv(envUpperBound)
+                        For ii = 0 To envUpperBound
                             MySL1(i).Menv(ii) = Project3D.Slabs(i).Menv(ii)
                             MySL1(i).Nenv(ii) = Project3D.Slabs(i).Nenv(ii)
                         Next
