@@ -209,8 +209,8 @@ Partial Public Class DeepMainElegant
     Private Sub CHK_UseCustomPileFactors_Click(sender As Object, e As System.EventArgs) Handles TOG_DAMAGE_COST_DO_NOT_PERFORM.Click
         Dim nSparent As Integer = getMyDSparent(Project3D.DesignSections, nDesignSection)
         Dim nSpStage As Integer = Project3D.DesignSections(nDesignSection).StageCur
-        Dim usue As Boolean = TOG_DAMAGE_COST_DO_NOT_PERFORM.Checked
-        DeepCommandCenter.ApplyPileFScustom(Project3D.DesignSections, nSparent, usue, nSpStage, True)
+        Dim useCustomFactors As Boolean = TOG_DAMAGE_COST_DO_NOT_PERFORM.Checked
+        DeepCommandCenter.ApplyPileFScustom(Project3D.DesignSections, nSparent, useCustomFactors, nSpStage, True)
         refreshViews()
     End Sub
 
