@@ -977,8 +977,8 @@ NextStep2026:
                     If DrawMyResults(SEL_ITEM_FE_SECTION) Then IsSelected = False
                 End If
 
-                Dim sado As Integer = SlopeStabilityStageAssumptions.GetObjectIndexFromStageNumber(P3.DesignSections(MSNO).SlopeStageAssumptions, nStageDisplay)
-                If sado < 0 Then
+                Dim assumIndex As Integer = SlopeStabilityStageAssumptions.GetObjectIndexFromStageNumber(P3.DesignSections(MSNO).SlopeStageAssumptions, nStageDisplay)
+                If assumIndex < 0 Then
                     If P3.DesignSections(MSNO).SlopeSR(0).AUTO_Use Then
                         DrawSlopeAutoSearchXlimits(g, Xo, Zo, myLocalXY, nStageDisplay, P3.DesignSections(nSection).SlopeSR(0), P3.DesignSections(nSection), Project3D)
 
@@ -1002,7 +1002,7 @@ NextStep2026:
                     End If
                 Else
                     ' this draws the actual slope assumptions of the stage
-                    DrawSlopeItems(g, P3.DesignSections(MSNO).SlopeStageAssumptions(sado).SlopeSR, nStageDisplay, P3, nSection, MSNO, MyDSParent, myLocalXY, MyFont_Small, MyARTemp)
+                    DrawSlopeItems(g, P3.DesignSections(MSNO).SlopeStageAssumptions(assumIndex).SlopeSR, nStageDisplay, P3, nSection, MSNO, MyDSParent, myLocalXY, MyFont_Small, MyARTemp)
 
                 End If
             End If
