@@ -236,11 +236,11 @@ Partial Class FRM_Footing
         Try
             Dim I, values As Integer
             Dim Currentvalue As String
-            Dim enteredvalue As String = DirectCast(sender, Object).Text
+            Dim enteredvalue As String = sender.Text
 
-            values = DirectCast(sender, Object).Items.Count - 1
+            values = sender.Items.Count - 1
             For I = 0 To values
-                Currentvalue = DirectCast(sender, Object).Items.Item(I)
+                Currentvalue = sender.Items.Item(I)
                 If StrComp(enteredvalue, Currentvalue, CompareMethod.Text) = 0 Then
                     Exit Sub
                 End If
@@ -268,8 +268,8 @@ Partial Class FRM_Footing
     Private Sub TXT_Ctop_XX_Validating(sender As Object, e As CancelEventArgs) Handles TXT_Ctop_XX.Validating
         Try
             ValidateNumber(sender)
-            Dim d As Double = CDbl(DirectCast(sender, Object).Text)
-            Dim v As Double = CDbl(DirectCast(sender, Object).Text)
+            Dim d As Double = CDbl(sender.Text)
+            Dim v As Double = CDbl(sender.Text)
             tempFT.PreferredReinforcements.RTOPxx.C = v
         Catch ex As Exception
             e.Cancel = True
@@ -279,8 +279,8 @@ Partial Class FRM_Footing
     Private Sub TXT_Cbot_XX_Validating(sender As Object, e As CancelEventArgs) Handles TXT_CBot_XX.Validating
         Try
             ValidateNumber(sender)
-            Dim d As Double = CDbl(DirectCast(sender, Object).Text)
-            Dim v As Double = CDbl(DirectCast(sender, Object).Text)
+            Dim d As Double = CDbl(sender.Text)
+            Dim v As Double = CDbl(sender.Text)
             tempFT.PreferredReinforcements.RBOTxx.C = v
         Catch ex As Exception
             e.Cancel = True
@@ -290,8 +290,8 @@ Partial Class FRM_Footing
     Private Sub TXT_CtopYY_Validating(sender As Object, e As CancelEventArgs) Handles TXT_Ctop_yy.Validating
         Try
             ValidateNumber(sender)
-            Dim d As Double = CDbl(DirectCast(sender, Object).Text)
-            Dim v As Double = CDbl(DirectCast(sender, Object).Text)
+            Dim d As Double = CDbl(sender.Text)
+            Dim v As Double = CDbl(sender.Text)
             tempFT.PreferredReinforcements.RTOPyy.C = v
         Catch ex As Exception
             e.Cancel = True
@@ -301,8 +301,8 @@ Partial Class FRM_Footing
     Private Sub TXT_Cbot_YY_Validating(sender As Object, e As CancelEventArgs) Handles TXT_Cbot_YY.Validating
         Try
             ValidateNumber(sender)
-            Dim d As Double = CDbl(DirectCast(sender, Object).Text)
-            Dim v As Double = CDbl(DirectCast(sender, Object).Text)
+            Dim d As Double = CDbl(sender.Text)
+            Dim v As Double = CDbl(sender.Text)
             tempFT.PreferredReinforcements.RBOTyy.C = v
         Catch ex As Exception
             e.Cancel = True
@@ -334,8 +334,8 @@ Partial Class FRM_Footing
     Private Sub TXT_RTOP_S_XX_Validating(sender As Object, e As CancelEventArgs) Handles TXT_RTOP_S_xx.Validating
         Try
             ValidateNumber(sender)
-            Dim d As Double = CDbl(DirectCast(sender, Object).Text)
-            Dim v As Double = CDbl(DirectCast(sender, Object).Text)
+            Dim d As Double = CDbl(sender.Text)
+            Dim v As Double = CDbl(sender.Text)
             tempFT.PreferredReinforcements.RTOPxx.Space = v
         Catch ex As Exception
             e.Cancel = True
@@ -346,8 +346,8 @@ Partial Class FRM_Footing
     Private Sub TXT_RBOT_S_XX_Validating(sender As Object, e As CancelEventArgs) Handles TXT_RBOT_S_xx.Validating
         Try
             ValidateNumber(sender)
-            Dim d As Double = CDbl(DirectCast(sender, Object).Text)
-            Dim v As Double = CDbl(DirectCast(sender, Object).Text)
+            Dim d As Double = CDbl(sender.Text)
+            Dim v As Double = CDbl(sender.Text)
             tempFT.PreferredReinforcements.RBOTxx.Space = v
         Catch ex As Exception
             e.Cancel = True
@@ -358,8 +358,8 @@ Partial Class FRM_Footing
     Private Sub TXT_Rtop_S_YY_Validating(sender As Object, e As CancelEventArgs) Handles TXT_RTOP_S_yy.Validating
         Try
             ValidateNumber(sender)
-            Dim d As Double = CDbl(DirectCast(sender, Object).Text)
-            Dim v As Double = CDbl(DirectCast(sender, Object).Text)
+            Dim d As Double = CDbl(sender.Text)
+            Dim v As Double = CDbl(sender.Text)
             tempFT.PreferredReinforcements.RTOPyy.Space = v
         Catch ex As Exception
             e.Cancel = True
@@ -370,8 +370,8 @@ Partial Class FRM_Footing
     Private Sub TXT_Rbot_S_YY_Validating(sender As Object, e As CancelEventArgs) Handles TXT_RBOT_S_yy.Validating
         Try
             ValidateNumber(sender)
-            Dim d As Double = CDbl(DirectCast(sender, Object).Text)
-            Dim v As Double = CDbl(DirectCast(sender, Object).Text)
+            Dim d As Double = CDbl(sender.Text)
+            Dim v As Double = CDbl(sender.Text)
             tempFT.PreferredReinforcements.RBOTyy.Space = v
         Catch ex As Exception
             e.Cancel = True
