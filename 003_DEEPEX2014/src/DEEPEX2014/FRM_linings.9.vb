@@ -240,7 +240,7 @@ Partial Public Class FRM_linings
             Select Case WallTypeClasses(MyW1(nLST).WallTypeClassIndex).SteelBeamType
                 Case MOD_WallTypeClass.SteelMemberType.Wideflange
                     Dim MyMem As String = " "
-                    MyMem = CType(Sender, Object).Text
+                    MyMem = Sender.Text
                     If MyMem = "" Then MyMem = " "
                     MOD_SteelBeams.GetSteelBeamFromDataBaseNew(MyMem, MyBEam, ReadMetricSteelMemberDatabase, Project3D.GeneralInfo.UnitSystem, True)
                     UpdateSoldierPileForm(MyBEam)
@@ -248,7 +248,7 @@ Partial Public Class FRM_linings
                     MyW1(nLST).Beam.Name = MyMem
                 Case 3, 4
                     Dim MyMem2 As String = " "
-                    MyMem2 = CType(Sender, Object).Text
+                    MyMem2 = Sender.Text
                     If MyMem2 = "" Then MyMem2 = " "
                     MOD_SteelBeams.GetSteelBeamFromDataBaseNew(MyMem2, MyBEam, ReadMetricSteelMemberDatabase, Project3D.GeneralInfo.UnitSystem, True)
                     UpdateSoldierPileForm(MyBEam)
