@@ -20,7 +20,7 @@ Partial Public Class FRM_Wizard
             Dim Nstr As String = " supports "
             ' The Double conversion throws on non-numeric text. The Catch block then turns that
             ' into a cancelled validation, like the explicit throws.
-            Dim Ntotal As Double = CType(sender, System.Object).Text
+            Dim Ntotal As Double = sender.Text
             Dim Ncurr As Double = Math.Min(Nmax, Math.Round(L_width / 2, 2))
             Dim MyStr As String
             If Ntotal < 0 Then 'we allow zero
@@ -70,7 +70,7 @@ Partial Public Class FRM_Wizard
         Dim MyU As String
         Try
             MOD_DesignSections.ValidateNumber(sender)
-            Dim q As Double = CType(sender, System.Object).Text
+            Dim q As Double = sender.Text
             If Project3D.GeneralInfo.UnitSystem = 1 Then
                 qmin = 0 : MyU = "ksf"
             Else
@@ -95,7 +95,7 @@ Partial Public Class FRM_Wizard
         'Type-specific validation
         Try
             ValidatePositiveNumber(sender)
-            Dim q As Double = CType(sender, System.Object).Text
+            Dim q As Double = sender.Text
         Catch ex As Exception
             e.Cancel = True
             ErrorProvider1.SetError(sender, ex.Message)
