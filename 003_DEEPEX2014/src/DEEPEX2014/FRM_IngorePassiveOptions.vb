@@ -118,11 +118,11 @@ Public Class FRM_IngorePassiveOptions
     End Sub
 
     Private Sub RB_Apply_ToStage_CheckedChanged(sender As Object, e As EventArgs) Handles RB_Apply_ToStage.CheckedChanged
-        CBX_ApplyStage.Enabled = CBool(RB_Apply_ToStage.Checked)
+        CBX_ApplyStage.Enabled = RB_Apply_ToStage.Checked
     End Sub
 
     Private Sub RB_Apply_FromStageToStage_CheckedChanged(sender As Object, e As EventArgs) Handles RB_Apply_FromStageToStage.CheckedChanged
-        PAN_ApplyToStages.Enabled = CBool(RB_Apply_FromStageToStage.Checked)
+        PAN_ApplyToStages.Enabled = RB_Apply_FromStageToStage.Checked
     End Sub
 
     Private Sub BTNOk_Click(sender As Object, e As EventArgs) Handles BTNOk.Click
@@ -135,7 +135,7 @@ Public Class FRM_IngorePassiveOptions
     End Sub
 
     Private Sub CHK_IgnorePassive_CheckedChanged(sender As Object, e As EventArgs) Handles CHK_IgnorePassive.CheckedChanged
-        Panel2.Enabled = CBool(Me.CHK_IgnorePassive.Checked)
+        Panel2.Enabled = Me.CHK_IgnorePassive.Checked
     End Sub
 
     Public Sub Form_loading(sender As Object, e As EventArgs) Handles MyBase.Load
