@@ -349,7 +349,7 @@ Partial Public Class FRM_SegmentalLining
 
 
             If Not TXT_Name.Text = "" Then
-                x = CStr(TXT_Name.Text)
+                x = TXT_Name.Text
                 val.PANELS(tag).Name = x
             Else
                 ' An empty name is stored as a single space.
