@@ -43,7 +43,7 @@ Public Class FRM_Bench
             ' shown as degrees rounded to 3 places, so 0.5236 shows as 30. Any failure leaves the
             ' designer value.
             If SingleStageSurfaceAlpha(alpha, Project3D.DesignSections(nSectionCur1).Staging(nW1).S(MyN), IsLeft) = True Then
-                TXT_Angle.Text = (CDbl(Math.Round(alpha * 180 / Math.PI, 3)))
+                TXT_Angle.Text = (Math.Round(alpha * 180 / Math.PI, 3))
             End If
         Catch ex As Exception
         End Try
