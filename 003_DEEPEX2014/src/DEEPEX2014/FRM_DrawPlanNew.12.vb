@@ -511,7 +511,7 @@ WOUT:
 
             ' A raker within about 10 degrees of that normal snaps to it. For example, cos(9
             ' degrees) = 0.988 rounds to 0.99.
-            If (CDbl(Math.Round(Math.Cos(hAngle), 2)) >= 0.99) Then hAngle = 0
+            If (Math.Round(Math.Cos(hAngle), 2) >= 0.99) Then hAngle = 0
 
             tempStrut3D.AngleXY = DEG(hAngle)
             tempStrut3D.AngleZ = -30
