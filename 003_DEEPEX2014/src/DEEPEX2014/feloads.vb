@@ -129,8 +129,8 @@ Class MomentonWall
         ' Stages past the end of LF reuse its last factor. With 2 factors, stage 4 uses LF(1).
         Dim li As Integer = Math.Min(LF.Count - 1, load1.IsActive.GetUpperBound(0))
         For i As Integer = 0 To load.IsActive.GetUpperBound(0)
-            Dim kile As Integer = Math.Min(li, i)
-            load.M(i) *= LF(kile)
+            Dim factorIndex As Integer = Math.Min(li, i)
+            load.M(i) *= LF(factorIndex)
         Next
     End Sub
     Public Function getwallindex()
