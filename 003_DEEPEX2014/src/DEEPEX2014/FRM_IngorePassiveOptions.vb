@@ -19,25 +19,25 @@ Public Class FRM_IngorePassiveOptions
         InitializeComponent()
         InitFormLocale()
         With Project3D
-            Dim PI = GetMyDSparent(.DesignSections, DS_index)
+            Dim nDSparent = GetMyDSparent(.DesignSections, DS_index)
             MyStageIndex = MyN
 
             ' All three lists are filled from wall 0's stages, so a selected index is used as the
             ' same stage number on every wall.
-            UpdateStageListComboBox(.DesignSections(PI).Staging(0).S, Me.CBX_ApplyStage)
-            UpdateStageListComboBox(.DesignSections(PI).Staging(0).S, Me.CBX_Stage1)
-            UpdateStageListComboBox(.DesignSections(PI).Staging(0).S, Me.CBX_Stage2)
+            UpdateStageListComboBox(.DesignSections(nDSparent).Staging(0).S, Me.CBX_ApplyStage)
+            UpdateStageListComboBox(.DesignSections(nDSparent).Staging(0).S, Me.CBX_Stage1)
+            UpdateStageListComboBox(.DesignSections(nDSparent).Staging(0).S, Me.CBX_Stage2)
 
-            UpdateMyFRM(.DesignSections(PI), MyN, MyWallIndex)
+            UpdateMyFRM(.DesignSections(nDSparent), MyN, MyWallIndex)
             Me.CBX_ApplyStage.SelectedIndex = MyStageIndex
             Me.CBX_Stage1.SelectedIndex = 0
-            Me.CBX_Stage2.SelectedIndex = .DesignSections(PI).GetNumberOfStages()
+            Me.CBX_Stage2.SelectedIndex = .DesignSections(nDSparent).GetNumberOfStages()
             ' ShowDialog runs inside the constructor, so the stages are updated before New
             ' returns. GetVals is true only after OK; Cancel or the window's close box leaves
             ' every stage unchanged.
             Me.ShowDialog()
             If GetVals = True Then
-                GetForm(.DesignSections(PI), MyWallIndex)
+                GetForm(.DesignSections(nDSparent), MyWallIndex)
             End If
         End With
     End Sub
