@@ -92,7 +92,7 @@ Partial Public Class DeepMainElegant
                 SN = SN.Replace(" ", "")
                 Dim splSN As String()
                 splSN = SN.Split(",")
-                Dim moda As New List(Of Integer)
+                Dim codeIndexes As New List(Of Integer)
                 Dim t As New List(Of String)
                 Dim i23, nup As Integer
                 nup = splSN.GetUpperBound(0)
@@ -101,14 +101,14 @@ Partial Public Class DeepMainElegant
                 While mi <= nup
                     ' A non-numeric entry fails conversion here; the outer Catch then ends the
                     ' whole command without a message.
-                    moda.Add(splSN(mi))
-                    t.Add(SoilCodes(moda(mi)).Name)
+                    codeIndexes.Add(splSN(mi))
+                    t.Add(SoilCodes(codeIndexes(mi)).Name)
                     mi += 1
                 End While
-                SC = moda(0)
+                SC = codeIndexes(0)
                 Dim a As New FRM_ListSelect(t, "Select from available code configurations", 0)
                 If Not a.SelectIndx < 0 Then
-                    SC = moda(a.SelectIndx)
+                    SC = codeIndexes(a.SelectIndx)
                 End If
 
             Else
