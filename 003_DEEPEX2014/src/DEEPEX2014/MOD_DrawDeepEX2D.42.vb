@@ -135,7 +135,7 @@ Partial Module MOD_DrawDeepEX2D
                     PolygonPath.AddLine(X1, Y1, X2, Y2)
                     Y1 = Yo + (MyG.Ymax - RES.PT(i).PT.Y) * ScaleY + Offset * Sin(Ang) * ScaleY
                     X1 = Xo + (RES.PT(i).PT.X - MyG.Xmin) * ScaleX - Offset * Cos(Ang) * ScaleX
-                    g.DrawLine(dashedPen, CInt(X1), CInt(Y1), CInt(X2), CInt(Y2))
+                    g.DrawLine(dashedPen, X1, Y1, X2, Y2)
                     X1 = X2
                     Y1 = Y2
                 Next
