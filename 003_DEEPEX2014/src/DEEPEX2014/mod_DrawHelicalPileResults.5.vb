@@ -246,7 +246,7 @@ Partial Module MOD_DrawHelicalPileResults
             End If
             'draw total results
             Draw_NewSingleArrayGraph(g, RES.PYresponse(MyN).P, RES.PYresponse(MyN).y, 1.0#,
-                        G1, DrawResultsSettings(24), G1.ScaleX, xl, Xo, CInt(i2), False, "", 2, Brushes.LightBlue, False, G1, 2, MyFont)
+                        G1, DrawResultsSettings(24), G1.ScaleX, xl, Xo, i2, False, "", 2, Brushes.LightBlue, False, G1, 2, MyFont)
 
 
             'get max min y value
@@ -263,7 +263,7 @@ Partial Module MOD_DrawHelicalPileResults
                 yp(1) = RES.PYresponse(MyN).y(RES.PYresponse(MyN).y.GetUpperBound(0))
 
                 Draw_NewSingleArrayGraph(g, xp, yp, 1.0#,
-                        G1, DrawResultsSettings(37), G1.ScaleX, xl, Xo, CInt(i2), False, "", 0, Brushes.LightBlue, False, G1, 2, MyFont)
+                        G1, DrawResultsSettings(37), G1.ScaleX, xl, Xo, i2, False, "", 0, Brushes.LightBlue, False, G1, 2, MyFont)
 
             End If
             If DrawMyResults(38) Then
@@ -272,7 +272,7 @@ Partial Module MOD_DrawHelicalPileResults
                 yp(1) = RES.PYresponse(MyN).y(RES.PYresponse(MyN).y.GetUpperBound(0))
 
                 Draw_NewSingleArrayGraph(g, xp, yp, 1.0#,
-                        G1, DrawResultsSettings(38), G1.ScaleX, xl, Xo, CInt(i2), False, "", 0, Brushes.LightBlue, False, G1, 2, MyFont)
+                        G1, DrawResultsSettings(38), G1.ScaleX, xl, Xo, i2, False, "", 0, Brushes.LightBlue, False, G1, 2, MyFont)
             End If
 Errexit:
         End Sub
@@ -422,7 +422,7 @@ Errexit:
             DrawYAxis(g, i1, i2, G1, MyFontTitle, MyFont, 2)
 
             Draw_NewSingleArrayGraph(g, RES.PYresponse(MyN).P, RES.PYresponse(MyN).y, 1.0#,
-                        G1, DrawResultsSettings(24), G1.ScaleX, i1, Xo, CInt(i2), False, "", 2, Brushes.LightBlue, False, G1, 2, MyFont)
+                        G1, DrawResultsSettings(24), G1.ScaleX, i1, Xo, i2, False, "", 2, Brushes.LightBlue, False, G1, 2, MyFont)
 
 Errexit:
         End Sub
