@@ -1670,7 +1670,7 @@ Public Module MOD_PILE_DEEPFND
             x1 = CInt(x1 + WPile / 2 + 10)
 
             CMBstring = "Fshaft= " & Math.Round(CMB, MyI.RoundF) & MyI.UnitF
-            g.DrawString(CMBstring, MyFont, Brushes.Black, CInt(x1), CInt(y1))
+            g.DrawString(CMBstring, MyFont, Brushes.Black, x1, y1)
             MyPenC.Dispose()
             MyBrushC.Dispose()
 
@@ -1736,7 +1736,7 @@ Public Module MOD_PILE_DEEPFND
             x1 = CInt(x1 + (Math.Max(WPile, WGrout) / 2) + 10)
 
             CMBstring = "Fshaft= " & Math.Round(CMB, MyI.RoundF) & MyI.UnitF
-            g.DrawString(CMBstring, MyFont, Brushes.Black, CInt(x1), CInt(y1))
+            g.DrawString(CMBstring, MyFont, Brushes.Black, x1, y1)
             MyPenC.Dispose()
             MyBrushC.Dispose()
 
@@ -2334,7 +2334,7 @@ ByRef MyFont As Font, ByRef Hres As HelicalPileResults)
                 ' The box is raised further by height·|cos Angle|. A vertical pile (cos 90° = 0)
                 ' gets no extra raise; a horizontal one is raised by the full height.
                 y2 = CInt(y2 + (0 - height) * Math.Abs(Math.Cos(Angle * Math.PI / 180)))
-                g.DrawString(CAPSTRING_ALL, MyFont, MyBrushC, CInt(x2), CInt(y2))
+                g.DrawString(CAPSTRING_ALL, MyFont, MyBrushC, x2, y2)
 
             End If
 
