@@ -421,7 +421,7 @@ Partial Module MOD_RT_WALL
                                     ' of the tail.
                                     NUM = CInt(xx1 - g.MeasureString(mystr, stringFont).Width - 1)
                                 Else
-                                    NUM = CInt(xx1)
+                                    NUM = xx1
                                 End If
                                 g.DrawString(mystr, stringFont, MyBrush, NUM, yy1)
                             End If
