@@ -216,7 +216,7 @@ Partial Module MOD_RT_WALL
 
             If RL.xDir(i) Then
                 x2 = CInt(Xo + (RL.xp(i) - MyG.Xmin) * SCLX)
-                y2 = CInt(y1)
+                y2 = y1
                 ' A zero stress gives a zero-length arrow, which is not drawn.
                 If x2 <> x1 Then
                     MODgraphs.Draw_Arrow_FromTo(g, x1, y1, x2, y2, Math.Round(vali(i, MyN), 3), False, Color.Black, MyFont, MyBrushF)
