@@ -137,7 +137,7 @@ Partial Module MOD_PileClass
 
 #Region "shear xx"
         Function ReturnMaxShearXX(OptIncludeShearCap As Boolean) As Double
-            Return ReturnMaxShearXX(MyRes.StressPoints, CBool(OptIncludeShearCap))
+            Return ReturnMaxShearXX(MyRes.StressPoints, OptIncludeShearCap)
         End Function
 
         ''' <summary>
@@ -148,7 +148,7 @@ Partial Module MOD_PileClass
             Dim MyMmin As Double
             Dim MyMmax As Double
 
-            ReturnMaxMinShearXX(MyMmin, MyMmax, S, CBool(OptIncludeShearCap))
+            ReturnMaxMinShearXX(MyMmin, MyMmax, S, OptIncludeShearCap)
             Return Math.Max(Math.Abs(MyMmin), Math.Abs(MyMmax))
         End Function
 
@@ -160,7 +160,7 @@ Partial Module MOD_PileClass
             MyMmax = 0
 
             For ct = 0 To S.GetUpperBound(0)
-                ReturnMaxMinShear(ct, Mmin, Mmax, S(ct), CBool(OptIncludeShearCap))
+                ReturnMaxMinShear(ct, Mmin, Mmax, S(ct), OptIncludeShearCap)
                 MyMmin = Math.Min(Mmin, MyMmin)
                 MyMmax = Math.Max(Mmax, MyMmax)
             Next ct
