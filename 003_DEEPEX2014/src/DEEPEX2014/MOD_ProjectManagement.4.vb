@@ -177,7 +177,7 @@ Partial Module MOD_ProjectManagement
         ' line per crew, matching the shape built above.
         For i2 = 0 To NG
 
-            ReDim Preserve T.Crews(i2).IsActive(CInt(c))
+            ReDim Preserve T.Crews(i2).IsActive(c)
 
             For zz = 0 To c
 
@@ -203,7 +203,7 @@ Partial Module MOD_ProjectManagement
 
             For j = 0 To T.Crews(i2).SubCrews.GetUpperBound(0)
 
-                ReDim Preserve T.Crews(i2).SubCrews(j).IsActive(CInt(c))
+                ReDim Preserve T.Crews(i2).SubCrews(j).IsActive(c)
 
                 For zz = 0 To c
                     If zz < c Then
@@ -224,7 +224,7 @@ Partial Module MOD_ProjectManagement
 
                 For k = 0 To T.Crews(i2).SubCrews(j).Crews.GetUpperBound(0)
 
-                    ReDim Preserve T.Crews(i2).SubCrews(j).Crews(k).IsActive(CInt(c))
+                    ReDim Preserve T.Crews(i2).SubCrews(j).Crews(k).IsActive(c)
 
 
                     For zz = 0 To c
