@@ -564,7 +564,7 @@ Namespace DEEPEX2014
 				Dim myAngle As Double
 
 				If Find_VALatX(FricAngle_t, FricAngle_M, qcByPa, tanPhi, 0) Then
-					myAngle = CType(tanPhi, Double)
+					myAngle = tanPhi
 					' For sand the angle is capped at 40 degrees.
 					If OptIsSand Then myAngle = System.Math.Min(myAngle, 40.0)
 					Return myAngle
