@@ -560,11 +560,11 @@ Namespace DEEPEX2014
 				FricAngle_M(5) = CType(45.0, Double)
 
 
-				Dim tanPhi As Double
+				Dim phiDeg As Double
 				Dim myAngle As Double
 
-				If Find_VALatX(FricAngle_t, FricAngle_M, qcByPa, tanPhi, 0) Then
-					myAngle = tanPhi
+				If Find_VALatX(FricAngle_t, FricAngle_M, qcByPa, phiDeg, 0) Then
+					myAngle = phiDeg
 					' For sand the angle is capped at 40 degrees.
 					If OptIsSand Then myAngle = System.Math.Min(myAngle, 40.0)
 					Return myAngle
