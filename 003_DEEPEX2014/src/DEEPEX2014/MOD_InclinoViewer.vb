@@ -338,7 +338,7 @@ Partial Public Module MOD_InclinoViewer
         Dim ZoomImage As Image
         ' Convert.ToInt32 rounds half to even, so 101 pixels at 0.5 becomes 50. ZoomValue must
         ' leave width and height at least 1 pixel.
-        ZoomImage = New Bitmap(CType(Original, Image), Convert.ToInt32(Original.Width * ZoomValue), Convert.ToInt32(Original.Height * ZoomValue))
+        ZoomImage = New Bitmap(Original, Convert.ToInt32(Original.Width * ZoomValue), Convert.ToInt32(Original.Height * ZoomValue))
         Dim gZoomImage As Graphics = Graphics.FromImage(ZoomImage)
         gZoomImage.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
         g.DrawImage(ZoomImage, Xo, Yo)
@@ -353,7 +353,7 @@ Partial Public Module MOD_InclinoViewer
                                ByRef Yo As Integer)
 
         ' The scaled bitmap is returned through the ByRef ZoomImage argument.
-        ZoomImage = New Bitmap(CType(Original, Image), Convert.ToInt32(Original.Width * ZoomValue), Convert.ToInt32(Original.Height * ZoomValue))
+        ZoomImage = New Bitmap(Original, Convert.ToInt32(Original.Width * ZoomValue), Convert.ToInt32(Original.Height * ZoomValue))
 
     End Sub
     Public Sub ReturnExistReadingFiles(aDIR As String, ByRef MyFiles() As String)
