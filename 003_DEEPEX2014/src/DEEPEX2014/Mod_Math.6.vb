@@ -590,20 +590,20 @@ Partial Module Mod_Math
 
 
     Public Function Node_Distance(ByRef N1 As NODE, ByRef N2 As NODE) As Double
-        Dim DeltaX As Double = (N2.X - N1.X) ^ 2 + (N2.Y - N1.Y) ^ 2 + (N2.Z - N1.Z) ^ 2
-        Return Math.Sqrt(DeltaX)
+        Dim distSquared As Double = (N2.X - N1.X) ^ 2 + (N2.Y - N1.Y) ^ 2 + (N2.Z - N1.Z) ^ 2
+        Return Math.Sqrt(distSquared)
 
     End Function
 
     Public Function Node_Distance(ByRef N1 As sNodeCl, ByRef N2 As sNodeCl) As Double
-        Dim DeltaX As Double = (N2.x - N1.x) ^ 2 + (N2.y - N1.y) ^ 2 + (N2.z - N1.z) ^ 2
-        Return Math.Sqrt(DeltaX)
+        Dim distSquared As Double = (N2.x - N1.x) ^ 2 + (N2.y - N1.y) ^ 2 + (N2.z - N1.z) ^ 2
+        Return Math.Sqrt(distSquared)
 
     End Function
 
     Public Function Node_Distance(ByRef N1 As Vertex, ByRef N2 As Vertex) As Double
-        Dim DeltaX As Double = (N2.x - N1.x) ^ 2 + (N2.y - N1.y) ^ 2 + (N2.z - N1.z) ^ 2
-        Return Math.Sqrt(DeltaX)
+        Dim distSquared As Double = (N2.x - N1.x) ^ 2 + (N2.y - N1.y) ^ 2 + (N2.z - N1.z) ^ 2
+        Return Math.Sqrt(distSquared)
 
     End Function
 
@@ -621,8 +621,8 @@ Partial Module Mod_Math
             N1N = Math.Max(N1N, 0)
 
 
-            Dim DeltaX As Double = (N2.X - N1.X) ^ 2 + (N2.Y - N1.Y) ^ 2 + (N2.Z - N1.Z(N1N)) ^ 2
-            Return Math.Sqrt(DeltaX)
+            Dim distSquared As Double = (N2.X - N1.X) ^ 2 + (N2.Y - N1.Y) ^ 2 + (N2.Z - N1.Z(N1N)) ^ 2
+            Return Math.Sqrt(distSquared)
         Catch ex As Exception
             Return 0
         End Try
@@ -643,8 +643,8 @@ Partial Module Mod_Math
             N1N = Math.Min(N1.Z.GetUpperBound(0), MyN)
             N1N = Math.Max(N1N, 0)
 
-            Dim DeltaX As Double = (N2.X - N1.X) ^ 2 + (N2.Y - N1.Y) ^ 2 + (N2.Z(N2N) - N1.Z(N1N)) ^ 2
-            Return Math.Sqrt(DeltaX)
+            Dim distSquared As Double = (N2.X - N1.X) ^ 2 + (N2.Y - N1.Y) ^ 2 + (N2.Z(N2N) - N1.Z(N1N)) ^ 2
+            Return Math.Sqrt(distSquared)
         Catch ex As Exception
 
         End Try
@@ -657,45 +657,45 @@ Partial Module Mod_Math
             N2N = Math.Min(N2.Z.GetUpperBound(0), MyN)
             N2N = Math.Max(N2N, 0)
 
-            Dim DeltaX As Double = (N2.X - N1.X) ^ 2 + (N2.Y - N1.Y) ^ 2 + (N2.Z(N2N) - N1.Z) ^ 2
-            Return Math.Sqrt(DeltaX)
+            Dim distSquared As Double = (N2.X - N1.X) ^ 2 + (N2.Y - N1.Y) ^ 2 + (N2.Z(N2N) - N1.Z) ^ 2
+            Return Math.Sqrt(distSquared)
         Catch ex As Exception
 
         End Try
     End Function
     Public Function Node_Distance(ByRef N1 As MOD_RC_Slab.Node3D, ByRef N2 As MOD_RC_Slab.Node3D) As Double
-        Dim DeltaX As Double = (N2.X - N1.X) ^ 2 + (N2.Y - N1.Y) ^ 2 + (N2.Z - N1.Z) ^ 2
-        Return Math.Sqrt(DeltaX)
+        Dim distSquared As Double = (N2.X - N1.X) ^ 2 + (N2.Y - N1.Y) ^ 2 + (N2.Z - N1.Z) ^ 2
+        Return Math.Sqrt(distSquared)
     End Function
 
 
     Public Function Node_DistancePlan(ByRef N1 As NODE, ByRef N2 As NODE) As Double
-        Dim DeltaX As Double = (N2.X - N1.X) ^ 2 + (N2.Y - N1.Y) ^ 2
-        Return Math.Sqrt(DeltaX)
+        Dim distSquared As Double = (N2.X - N1.X) ^ 2 + (N2.Y - N1.Y) ^ 2
+        Return Math.Sqrt(distSquared)
     End Function
     Public Function Node_DistancePlan(ByRef N1 As ModMain.Dpoint, ByRef N2 As ModMain.Dpoint) As Double
-        Dim DeltaX As Double = (N2.X - N1.X) ^ 2 + (N2.Y - N1.Y) ^ 2
-        Return Math.Sqrt(DeltaX)
+        Dim distSquared As Double = (N2.X - N1.X) ^ 2 + (N2.Y - N1.Y) ^ 2
+        Return Math.Sqrt(distSquared)
     End Function
     Public Function Node_DistancePlan(ByRef N1 As MOD_RC_Slab.Node3D, ByRef N2 As MOD_RC_Slab.Node3D) As Double
-        Dim DeltaX As Double = (N2.X - N1.X) ^ 2 + (N2.Y - N1.Y) ^ 2
-        Return Math.Sqrt(DeltaX)
+        Dim distSquared As Double = (N2.X - N1.X) ^ 2 + (N2.Y - N1.Y) ^ 2
+        Return Math.Sqrt(distSquared)
     End Function
     Public Function Node_DistancePlan(ByRef N1 As MOD_SettlementSegment.SettlementPoint, ByRef N2 As MOD_SettlementSegment.SettlementPoint) As Double
-        Dim DeltaX As Double = (N2.x - N1.x) ^ 2 + (N2.y - N1.y) ^ 2
-        Return Math.Sqrt(DeltaX)
+        Dim distSquared As Double = (N2.x - N1.x) ^ 2 + (N2.y - N1.y) ^ 2
+        Return Math.Sqrt(distSquared)
     End Function
     Public Function Node_DistancePlan(ByRef N1 As sNodeCl, ByRef N2 As sNodeCl) As Double
-        Dim DeltaX As Double = (N2.x - N1.x) ^ 2 + (N2.y - N1.y) ^ 2
-        Return Math.Sqrt(DeltaX)
+        Dim distSquared As Double = (N2.x - N1.x) ^ 2 + (N2.y - N1.y) ^ 2
+        Return Math.Sqrt(distSquared)
     End Function
     Public Function Node_DistancePlan(ByRef N1 As MOD_RC_Slab.Node3D, ByRef N2 As NODE) As Double
-        Dim DeltaX As Double = (N2.X - N1.X) ^ 2 + (N2.Y - N1.Y) ^ 2
-        Return Math.Sqrt(DeltaX)
+        Dim distSquared As Double = (N2.X - N1.X) ^ 2 + (N2.Y - N1.Y) ^ 2
+        Return Math.Sqrt(distSquared)
     End Function
     Public Function Node_DistancePlan(ByRef N1 As NODE, ByRef N2 As MOD_RC_Slab.Node3D) As Double
-        Dim DeltaX As Double = (N2.X - N1.X) ^ 2 + (N2.Y - N1.Y) ^ 2
-        Return Math.Sqrt(DeltaX)
+        Dim distSquared As Double = (N2.X - N1.X) ^ 2 + (N2.Y - N1.Y) ^ 2
+        Return Math.Sqrt(distSquared)
     End Function
     ''' <summary>
     ''' t is not clamped, so a targetZ outside the two elevations gives a point on the extended
