@@ -34,8 +34,7 @@ Module MOD_GRPD_Design_Codes
             Dim avTemp As Double = SEC.Return_Asw(TreatAsSlab)
             Asw_Calc = avTemp
             Dim DVtemp As Double = SEC.Return_Dv(OptLookAtBot)
-            Dim Temp As Double = Return_Vf_LRFD_DET(M, PHI_MAT, SEC, MyI, OptLookAtBot, myxml, DVtemp, avTemp, SEC.Rv, SEC.Sv)
-            Return Temp
+            Return Return_Vf_LRFD_DET(M, PHI_MAT, SEC, MyI, OptLookAtBot, myxml, DVtemp, avTemp, SEC.Rv, SEC.Sv)
         End Function
 
 
