@@ -151,8 +151,7 @@ Module MOD_RowesMethod
         ''' ratio.
         ''' </summary>
         Public Function p_ratio(ByRef Hinches As Double, ByRef Dinches As Double, ByRef EI_lbs_in2 As Double) As Double
-            Dim Foo As Double = ((Hinches + Dinches) ^ 4) / EI_lbs_in2
-            Return Foo
+            Return ((Hinches + Dinches) ^ 4) / EI_lbs_in2
         End Function
         ''' <summary>
         ''' rRatio must stay ascending and the same length as rFactor (18 entries each). The clamps
