@@ -45,12 +45,10 @@ Partial Module MOD_OpenSees
 
         Public Function ExportLeftWall_StageLeft(ByRef DS As DEEPEX2014.DesignSection, ByRef P3 As Project3D_Deep) As String
             ' Only the first staging list and the section's own boring are used.
-            Dim OUT As String = ExportSide(DS.Staging(0).S, -1, DS, 0, P3.Borings.Item(DS.BoringIndex), DS.UseCustomLineMode)
-            Return OUT
+            Return ExportSide(DS.Staging(0).S, -1, DS, 0, P3.Borings.Item(DS.BoringIndex), DS.UseCustomLineMode)
         End Function
         Public Function ExportLeftWall_StageRight(ByRef DS As DEEPEX2014.DesignSection, ByRef P3 As Project3D_Deep) As String
-            Dim OUT As String = ExportSide(DS.Staging(0).S, 1, DS, 0, P3.Borings.Item(DS.BoringIndex), DS.UseCustomLineMode)
-            Return OUT
+            Return ExportSide(DS.Staging(0).S, 1, DS, 0, P3.Borings.Item(DS.BoringIndex), DS.UseCustomLineMode)
         End Function
 
         ''' <summary>
