@@ -235,8 +235,7 @@ Partial Module MOD_SegmentalLining
             Dim area As Double = 0.5 * ThetaRAD * (route1 ^ 2 - route3 ^ 2)
             ' Continuing the example with gCONC = 25, width = 1.5 and ConvDX = 1: 0.9425 * 25 *
             ' 1.5 = 35.34.
-            Dim ans As Double = area * gCONC * width * MyI.ConvDX
-            Return ans
+            Return area * gCONC * width * MyI.ConvDX
         End Function
 
     End Class
