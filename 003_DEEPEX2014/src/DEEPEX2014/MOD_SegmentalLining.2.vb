@@ -226,13 +226,13 @@ Partial Module MOD_SegmentalLining
             '- along smallest side
             Dim ThetaRAD As Double = RAD(THETA_DEG)
 
-            Dim route1 As Double = GetOuterRadius(MyI)
+            Dim rOuter As Double = GetOuterRadius(MyI)
             ' The inner radius is always the outer radius minus the full scaled thickness,
             ' whatever RADIUS_TYPE is.
-            Dim route3 As Double = route1 - T * MyI.ConvDX
+            Dim rInner As Double = rOuter - T * MyI.ConvDX
             ' This is the area of an annular sector. For ThetaRAD = 1.0472, an outer radius of
             ' 3.15 and an inner radius of 2.85: 0.5 * 1.0472 * (9.9225 - 8.1225) = 0.9425.
-            Dim area As Double = 0.5 * ThetaRAD * (route1 ^ 2 - route3 ^ 2)
+            Dim area As Double = 0.5 * ThetaRAD * (rOuter ^ 2 - rInner ^ 2)
             ' Continuing the example with gCONC = 25, width = 1.5 and ConvDX = 1: 0.9425 * 25 *
             ' 1.5 = 35.34.
             Return area * gCONC * width * MyI.ConvDX
