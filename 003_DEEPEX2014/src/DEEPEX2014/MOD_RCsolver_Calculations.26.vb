@@ -378,8 +378,7 @@ Partial Module MOD_RCsolver_Calculations
                 Find_VALatX(R0, x, T0val, check)
                 ' Example: Tmin = 200 interpolates between the 240 min value (R1) and the 180 min
                 ' value (R0) read at the same depth x.
-                Dim Val As Double = Find_VALinBetweenX(Tmin, T01, T1val, T20, T0val)
-                Return Val
+                Return Find_VALinBetweenX(Tmin, T01, T1val, T20, T0val)
             End If
             ''-----------------------------------------------
         End Function
