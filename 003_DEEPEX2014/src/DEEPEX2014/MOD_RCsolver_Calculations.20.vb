@@ -239,8 +239,7 @@ Partial Module MOD_RCsolver_Calculations
 
         Public Shared Function Vfrc_ACI_OnlyFibers(ByRef CE As ConcreteSection, ByRef Ac As Double, ByRef sigmaCP As Double, ByRef p As Double, ByRef MyI As ProjectInformation) As Double
             ' Uses a fixed gammac of 1.5, passes the section height H as d and CE.Fe3 as fut_FRC.
-            Dim rv As Double = Vfrc_ACI_OnlyFibersBASE(CE.Fc, sigmaCP, Ac, 1.5, p, MyI, CE.H, CE.Fe3)
-            Return rv
+            Return Vfrc_ACI_OnlyFibersBASE(CE.Fc, sigmaCP, Ac, 1.5, p, MyI, CE.H, CE.Fe3)
         End Function
         Public Shared Function Vfrc_ACI_OnlyFibersBASE(ByRef fc As Double, ByRef sigmaCP As Double, ByRef Ac As Double, gammac As Double, ByRef p As Double, ByRef MyI As ProjectInformation, ByRef d As Double, ByRef fut_FRC As Double) As Double
             Dim FIBERVC As Double, fctm As Double, vfrc1 As Double, vfrc2 As Double
