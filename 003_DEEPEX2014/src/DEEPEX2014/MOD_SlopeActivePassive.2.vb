@@ -748,13 +748,13 @@ Partial Module MOD_SlopeActivePassive
                                 ' This is accepted only when both forces are numbers and the
                                 ' extrapolated surface MyC2 carries more thrust.
                                 If AUTO_ExtrapolateSurface(myline, myline00, MyC2, Xground, Zground) Then
-                                    Dim dillo As Double
-                                    dillo = CustomSurface_HorizontalForce(UseActiveTC, True, P, MyN, DS, tempUserCode, MyB, MySoils, SL, SLmin, EQKmin, Windex, UserSoilCase1, Xground,
+                                    Dim extrapolatedFx As Double
+                                    extrapolatedFx = CustomSurface_HorizontalForce(UseActiveTC, True, P, MyN, DS, tempUserCode, MyB, MySoils, SL, SLmin, EQKmin, Windex, UserSoilCase1, Xground,
                                                                        Zground, UseCustomLineMode, MyC2, UseSlopeCodeB, y3Dmin, y3Dmax, OptUseEQK, False, False, 0.0, 0.0, 0.0, CanRound, True, Is3D, Width3D, UseSVE3DLimit, SVE3Dmax, Efactor, IncludeNailsInRes, P3)
 
-                                    If Not Double.IsNaN(dillo) And Not Double.IsNaN(ActiveFx) Then
-                                        If dillo > ActiveFx Then
-                                            FXmin = dillo
+                                    If Not Double.IsNaN(extrapolatedFx) And Not Double.IsNaN(ActiveFx) Then
+                                        If extrapolatedFx > ActiveFx Then
+                                            FXmin = extrapolatedFx
                                             Copy(Me, SF)
                                             CopySlices(Me, SF)
                                             SF.DR_Side = DR_Side
