@@ -124,13 +124,13 @@ Partial Module MOD_SlopeActivePassive
             Ftol = SL.ForceTolerance / 100 'Acceptable FX tolerance [max % deviation from tightest FS]
             Ftol = Math.Max(Ftol, 0.001)
             ' Eight steps give nine trial positions, k1 = 0 to 8.
-            Dim cucu As Integer = 8
+            Dim nTrialSteps As Integer = 8
             Dim AutoXLdiff, AutoXRdiff, FX1min As Double
             Dim FX1RM As Double = 1000
             ' The right step is taken as min - max, so xRB moves from AUTO_XRmax toward
             ' AUTO_XRmin. For example, XLmin 0 and XLmax 8 give xLB = 0, 1, ..., 8.
-            AutoXLdiff = (SL.AUTO_XLmax - SL.AUTO_XLmin) / cucu
-            AutoXRdiff = (SL.AUTO_XRmin - SL.AUTO_XRmax) / cucu
+            AutoXLdiff = (SL.AUTO_XLmax - SL.AUTO_XLmin) / nTrialSteps
+            AutoXRdiff = (SL.AUTO_XRmin - SL.AUTO_XRmax) / nTrialSteps
 
             If DR_Side <= 0 Then
                 xLB = 0.5 * (SL.AUTO_XLmin + SL.AUTO_XLmax)
@@ -166,7 +166,7 @@ Partial Module MOD_SlopeActivePassive
                 Select Case InitialIncrementType
                     Case 0
                         '   INITIAL GRID-TYPE SEARCH
-                        For k1 = 0 To cucu
+                        For k1 = 0 To nTrialSteps
                             xLB = SL.AUTO_XLmin + AutoXLdiff * k1
                             xRB = SL.AUTO_XRmax + AutoXRdiff * k1
                             CanGetTrial = GenerateReasonableTrialCustomSurface(MyN, DS, xLB, xRB, myline, SL.AUTO_nP, DR_Side, tempUserCode, MyB, MySoils, SL, OptAllowTensionCrack, P3)
@@ -210,13 +210,13 @@ Partial Module MOD_SlopeActivePassive
                         ' 18.75, 17.625, and so on. For DR_Side <= 0 the left end moves and the
                         ' right end stays fixed; otherwise the right end moves out from XRmin.
                         ' Both lists hold 9 entries.
-                        ExpFact = ExponentialSegmentFactorLength(cucu, StepIncrement)
+                        ExpFact = ExponentialSegmentFactorLength(nTrialSteps, StepIncrement)
                         If DR_Side <= 0 Then
                             XLi = ExpFact * (SL.AUTO_XLmax - SL.AUTO_XLmin)
                             X1 = XLi
                             L0array.Add(SL.AUTO_XLmax)
                             R0array.Add(SL.AUTO_XRmax)
-                            For k1 = 1 To cucu
+                            For k1 = 1 To nTrialSteps
                                 X1 = XLi * StepIncrement ^ (k1 - 1)
                                 L0array.Add(L0array(k1 - 1) - X1)
                                 R0array.Add(SL.AUTO_XRmax)
@@ -226,7 +226,7 @@ Partial Module MOD_SlopeActivePassive
                             X1 = XRj
                             L0array.Add(SL.AUTO_XLmin)
                             R0array.Add(SL.AUTO_XRmin)
-                            For k1 = 1 To cucu
+                            For k1 = 1 To nTrialSteps
                                 X1 = XRj * StepIncrement ^ (k1 - 1)
                                 R0array.Add(R0array(k1 - 1) + X1)
                                 L0array.Add(SL.AUTO_XLmin)
@@ -275,7 +275,7 @@ Partial Module MOD_SlopeActivePassive
                     '///////////////////////////////////////////////
                     '   REPEAT FIRST PASS - FIXED ORIENTATION WEDGE 
                     '///////////////////////////////////////////////
-                    For k1 = 0 To cucu
+                    For k1 = 0 To nTrialSteps
                         xLB = SL.AUTO_XLmin + AutoXLdiff * k1
                         xRB = SL.AUTO_XRmax + AutoXRdiff * k1
                         CanGetTrial = GenerateReasonableTrialCustomSurface(MyN, DS, xLB, xRB, myline, SL.AUTO_nP, DR_Side, tempUserCode, MyB, MySoils, SL, OptAllowTensionCrack, P3)
