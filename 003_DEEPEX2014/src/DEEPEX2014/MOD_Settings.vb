@@ -527,11 +527,11 @@ Module MOD_Settings
         attqEqKP.Value = local_EnableEqKpChanges.ToString
         eqKPNode.Attributes.Append(attqEqKP)
         soilpropertiesNode.AppendChild(eqKPNode)
-        Dim kozko = xdoc.CreateElement("auto_ko")
+        Dim autoKoNode = xdoc.CreateElement("auto_ko")
         Dim attAUtoko As XmlAttribute = xdoc.CreateAttribute("checked")
         attAUtoko.Value = local_Auto_SoikKo_Paratie.ToString
-        kozko.Attributes.Append(attAUtoko)
-        soilpropertiesNode.AppendChild(kozko)
+        autoKoNode.Attributes.Append(attAUtoko)
+        soilpropertiesNode.AppendChild(autoKoNode)
         Dim sizeStandardnode = xdoc.CreateElement("size_standard")
         sizeStandardnode.InnerXml = local_SizeStandard.ToString
         soilpropertiesNode.AppendChild(sizeStandardnode)
