@@ -271,25 +271,25 @@ Partial Module MOD_RT_WALL
             Dim slabtp As Double, slabbt As Double
             slabtp = Me.y(0) + Me.Tt
             slabbt = Me.x(0) + Me.B
-            Dim sned As Double = 0
+            Dim iTopSet As Double = 0
             For i = 0 To Me.RL.GetUpperBound(0)
                 If Not Me.RL(i).xp Is Nothing Then
                     Dim M = Me.RL(i).xp.GetUpperBound(0)
                     ' Both ends are matched with exact Double equality, so the line ends must
-                    ' carry exactly x(0)+B and y(0)+Tt. If no line matches, sned stays 0.
+                    ' carry exactly x(0)+B and y(0)+Tt. If no line matches, iTopSet stays 0.
                     If Me.RL(i).xp(0) = slabbt Or Me.RL(i).xp(M) = slabbt Then
                         If Me.RL(i).yp(0) = slabtp And Me.RL(i).yp(M) = slabtp Then
-                            sned = i
+                            iTopSet = i
                             Exit For
                         End If
                     End If
                 End If
             Next
 
-            ' The toe uses rebar sets sned and sned+2. Set sned feeds RStop, and set sned+2 feeds
+            ' The toe uses rebar sets iTopSet and iTopSet+2. Set iTopSet feeds RStop, and set iTopSet+2 feeds
             ' RSbot, including cover.
-            Dim iend As Double = sned + 2
-            iR1 = sned
+            Dim iend As Double = iTopSet + 2
+            iR1 = iTopSet
             iR2 = iend
 
             Dim Batt_AsBot As Double, Batt_AsTop As Double
@@ -297,7 +297,7 @@ Partial Module MOD_RT_WALL
             Dim iBL As Integer
             Batt_AsBot = 0
             Batt_AsTop = 0
-            iBL = sned
+            iBL = iTopSet
             Dim slab_c1, slab_c2 As Double
             Dim slab_N1, slab_n2 As Double, slab_s1, slab_s2 As Double
             slab_c1 = REB_C(iBL)
