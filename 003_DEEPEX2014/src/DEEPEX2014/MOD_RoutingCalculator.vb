@@ -1972,10 +1972,10 @@ Public Module MOD_RoutingCalculator
                         Dim ox As Double = L(IstartX).x2
                         L.Insert(IstartX + 1, o)
                         L(IstartX).x2 = o.x1
-                        Dim oxplc As RailTravelSegment = CType(L(IstartX).MemberwiseClone, RailTravelSegment)
-                        oxplc.x1 = o.x2
-                        oxplc.x2 = ox
-                        L.Insert(IstartX + 2, oxplc)
+                        Dim rightRemainder As RailTravelSegment = CType(L(IstartX).MemberwiseClone, RailTravelSegment)
+                        rightRemainder.x1 = o.x2
+                        rightRemainder.x2 = ox
+                        L.Insert(IstartX + 2, rightRemainder)
 
                     ElseIf o.x1 > L(IstartX).x1 And o.x2 = L(IstartX).x2 Then
                         L.Insert(IstartX + 1, o)
