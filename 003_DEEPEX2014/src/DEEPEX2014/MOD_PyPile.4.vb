@@ -225,9 +225,9 @@ Partial Module MOD_PyPile
                     sand.zo = Depth0
                     Return sand
                 Case 5
-                    Dim akin As New weakRockReese
-                    akin.UnderWater = False
-                    akin.inputweakRockReese(gw, _
+                    Dim rock As New weakRockReese
+                    rock.UnderWater = False
+                    rock.inputweakRockReese(gw, _
                                             z + Depth0, _
                                             z - 0.5 * Math.Abs(z) + Depth0, _
                                             soil.RockQu, _
@@ -236,24 +236,24 @@ Partial Module MOD_PyPile
                                             soil.E, _
                                             0, _
                                             0.0005)
-                    akin.zo = Depth0
-                    Return akin
+                    rock.zo = Depth0
+                    Return rock
                 Case 4
-                    Dim akin As New StiffClayReeseW
-                    akin.UnderWater = False
-                    akin.inputStiffClayW(gw, _
+                    Dim clay As New StiffClayReeseW
+                    clay.UnderWater = False
+                    clay.inputStiffClayW(gw, _
                                          z + Depth0, _
                                          z - 0.5 * Math.Abs(z) + Depth0, _
                                          soil.Su * ConvLl, _
                                          StressVtotal, _
                                          soil.gt * ConvGamaMoment, _
                                          soil.e50, lateralinfo.IsCyclicLoading)
-                    akin.zo = Depth0
-                    Return akin
+                    clay.zo = Depth0
+                    Return clay
                 Case 3
-                    Dim akin As New StiffClayReeseNW
-                    akin.UnderWater = False
-                    akin.inputStiffClayNW(gw, _
+                    Dim clay As New StiffClayReeseNW
+                    clay.UnderWater = False
+                    clay.inputStiffClayNW(gw, _
                                            z + Depth0, _
                                            z - 0.5 * Math.Abs(z) + Depth0, _
                                            soil.Su * ConvLl, _
@@ -262,8 +262,8 @@ Partial Module MOD_PyPile
                                            0.5, _
                                            soil.e50, lateralinfo.IsCyclicLoading, _
                                            lateralinfo.NoCycles)
-                    akin.zo = Depth0
-                    Return akin
+                    clay.zo = Depth0
+                    Return clay
                 Case Else
                     Return Nothing
             End Select
