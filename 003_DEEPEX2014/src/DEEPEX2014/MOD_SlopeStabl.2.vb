@@ -12,8 +12,8 @@ Partial Module MOD_SlopeStabl
         ' right end, skipping the wall width between MyW.X and MyW.X + MyW.W. Each end may have a
         ' straight wedge tangent to the circle. narm gets one lever arm per segment. The result is
         ' False when an end point is not found, and xs, ys and narm are then left as passed in.
-        Dim xpas As Double, ypas As Double, xact As Double, yact As Double
-        Dim ATAN_Pas As Double, ATAN_Act As Double
+        Dim xCircleRight As Double, yCircleRight As Double, xCircleLeft As Double, yCircleLeft As Double
+        Dim ATAN_CircleLeft As Double, ATAN_CircleRight As Double
         Dim xLeftWedgeAtSurface As Double, yLeftWedgeAtSurface As Double
         Dim xRightWedgeAtSurface As Double, yRightWedgeAtSurface As Double
         Dim dxWEDGE_LEFT As Double, dxWEDGE_RIGHT As Double
@@ -32,31 +32,31 @@ Partial Module MOD_SlopeStabl
         ' centre. For DR_Side -1 the left side takes A_act; for DR_Side 1 it takes A_pas.
         If DR_Side = -1 Then
             If S.IncludeAct Then
-                ATAN_Pas = PI + S.A_act * PI / 180
-                xact = Xc + R * Cos(ATAN_Pas)
-                yact = Yc + R * Sin(ATAN_Pas)
+                ATAN_CircleLeft = PI + S.A_act * PI / 180
+                xCircleLeft = Xc + R * Cos(ATAN_CircleLeft)
+                yCircleLeft = Yc + R * Sin(ATAN_CircleLeft)
             End If
 
 
             If S.IncludePas Then
-                ATAN_Act = 2 * PI - S.A_pas * PI / 180
-                xpas = Xc + R * Cos(ATAN_Act)
-                ypas = Yc + R * Sin(ATAN_Act)
+                ATAN_CircleRight = 2 * PI - S.A_pas * PI / 180
+                xCircleRight = Xc + R * Cos(ATAN_CircleRight)
+                yCircleRight = Yc + R * Sin(ATAN_CircleRight)
             End If
         End If
 
         If DR_Side = 1 Then
             If S.IncludePas Then
-                ATAN_Pas = PI + S.A_pas * PI / 180
-                xact = Xc + R * Cos(ATAN_Pas)
-                yact = Yc + R * Sin(ATAN_Pas)
+                ATAN_CircleLeft = PI + S.A_pas * PI / 180
+                xCircleLeft = Xc + R * Cos(ATAN_CircleLeft)
+                yCircleLeft = Yc + R * Sin(ATAN_CircleLeft)
             End If
 
 
             If S.IncludeAct Then
-                ATAN_Act = 2 * PI - S.A_act * PI / 180
-                xpas = Xc + R * Cos(ATAN_Act)
-                ypas = Yc + R * Sin(ATAN_Act)
+                ATAN_CircleRight = 2 * PI - S.A_act * PI / 180
+                xCircleRight = Xc + R * Cos(ATAN_CircleRight)
+                yCircleRight = Yc + R * Sin(ATAN_CircleRight)
             End If
         End If
 
@@ -84,18 +84,18 @@ Partial Module MOD_SlopeStabl
         GoTo LeftSideDone
 
 PasCaseLeft:
-        z = Y_Surface(MyN, xact, ST, MyW, P3, False)
+        z = Y_Surface(MyN, xCircleLeft, ST, MyW, P3, False)
         ' The wedge joint is used only when it lies at or below the ground. Otherwise the circle
         ' is taken up to the ground itself.
-        If yact <= z Then
-            ATAN_LEFT = ATAN_Pas
-            XLEFT = xact
-            YLEFT = yact
+        If yCircleLeft <= z Then
+            ATAN_LEFT = ATAN_CircleLeft
+            XLEFT = xCircleLeft
+            YLEFT = yCircleLeft
             bb = True
 
             ' Adding PI/2 to the radius angle gives the tangent direction, so the wedge leaves the
             ' circle without a kink. At 225 degrees the slope is -1.
-            TanFi = Tan(ATAN_Pas + PI / 2)
+            TanFi = Tan(ATAN_CircleLeft + PI / 2)
 
             LeftWedgeExists = Find_Line_StageIntersection(True, XLEFT, YLEFT, TanFi, ST, xLeftWedgeAtSurface, yLeftWedgeAtSurface)
 
@@ -135,16 +135,16 @@ LeftSideDone:
         GoTo RightSideDone
 
 PasCaseRight:
-        z = Y_Surface(MyN, xpas, ST, MyW, P3, False)
-        If ypas <= z Then
-            ATAN_RIGHT = ATAN_Act
-            XRIGHT = xpas
-            YRIGHT = ypas
+        z = Y_Surface(MyN, xCircleRight, ST, MyW, P3, False)
+        If yCircleRight <= z Then
+            ATAN_RIGHT = ATAN_CircleRight
+            XRIGHT = xCircleRight
+            YRIGHT = yCircleRight
             bb = True
 
-            ' ATAN_Act - 3*PI/2 gives the same tangent as ATAN_Act + PI/2, because Tan repeats
+            ' ATAN_CircleRight - 3*PI/2 gives the same tangent as ATAN_CircleRight + PI/2, because Tan repeats
             ' every PI. At 315 degrees the slope is +1.
-            TanFi = Tan(ATAN_Act - 3 * PI / 2)
+            TanFi = Tan(ATAN_CircleRight - 3 * PI / 2)
 
             RightWedgeExists = Find_Line_StageIntersection(False, XRIGHT, YRIGHT, TanFi, ST, xRightWedgeAtSurface, yRightWedgeAtSurface)
             If RightWedgeExists = False Then
@@ -203,7 +203,7 @@ RightSideDone:
         If LeftWedgeExists Then
             xs(0) = xLeftWedgeAtSurface
             ys(0) = yLeftWedgeAtSurface
-            TanFi = Tan(ATAN_Pas + PI / 2)
+            TanFi = Tan(ATAN_CircleLeft + PI / 2)
 
             For j = 1 To LeftNX
                 xs(j) = xs(0) + j * dxWEDGE_LEFT
@@ -247,7 +247,7 @@ RightSideDone:
             ' out from it.
             xs(iLeft) = XRIGHT
             ys(iLeft) = YRIGHT
-            TanFi = Tan(ATAN_Act - 3 * PI / 2)
+            TanFi = Tan(ATAN_CircleRight - 3 * PI / 2)
 
 
             For j = iLeft + 1 To iLeft + RightNX
