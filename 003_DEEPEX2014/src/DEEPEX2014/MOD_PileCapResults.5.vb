@@ -56,49 +56,49 @@ Partial Module MOD_PileCapResults
             l = 0
             For i = 0 To SlabNodes.Count - 1
                 Dim col As Color
-                Dim explel As Double
+                Dim barPosition As Double
                 ' SlabFEMresults chooses which per-node list and which min/max pair drive the
                 ' colour. Only Dz passes True to the colouring calls. Any value outside 1..11
                 ' gives light grey and position 0.
                 If systematicFEMmodel3D.SlabFEMresults = 1 Then
                     col = Coloring.getColor(Dx(i), Dxmin, Dxmax, False)
-                    explel = Coloring.getColorBarPosition(Dx(i), Dxmin, Dxmax, False)
+                    barPosition = Coloring.getColorBarPosition(Dx(i), Dxmin, Dxmax, False)
                 ElseIf systematicFEMmodel3D.SlabFEMresults = 2 Then
                     col = Coloring.getColor(Dy(i), Dymin, Dymax, False)
-                    explel = Coloring.getColorBarPosition(Dy(i), Dymin, Dymax, False)
+                    barPosition = Coloring.getColorBarPosition(Dy(i), Dymin, Dymax, False)
                 ElseIf systematicFEMmodel3D.SlabFEMresults = 3 Then
                     col = Coloring.getColor(Dz(i), Dzmin, Dzmax, True)
-                    explel = Coloring.getColorBarPosition(Dz(i), Dzmin, Dzmax, True)
+                    barPosition = Coloring.getColorBarPosition(Dz(i), Dzmin, Dzmax, True)
                 ElseIf systematicFEMmodel3D.SlabFEMresults = 4 Then
                     col = Coloring.getColor(q1(i), q1min, q1max, False)
-                    explel = Coloring.getColorBarPosition(q1(i), q1min, q1max, False)
+                    barPosition = Coloring.getColorBarPosition(q1(i), q1min, q1max, False)
 
                 ElseIf systematicFEMmodel3D.SlabFEMresults = 5 Then
                     col = Coloring.getColor(q2(i), q2min, q2max, False)
-                    explel = Coloring.getColorBarPosition(q2(i), q2min, q2max, False)
+                    barPosition = Coloring.getColorBarPosition(q2(i), q2min, q2max, False)
 
                 ElseIf systematicFEMmodel3D.SlabFEMresults = 6 Then
                     col = Coloring.getColor(m11(i), m11min, m11max, False)
-                    explel = Coloring.getColorBarPosition(m11(i), m11min, m11max, False)
+                    barPosition = Coloring.getColorBarPosition(m11(i), m11min, m11max, False)
                 ElseIf systematicFEMmodel3D.SlabFEMresults = 7 Then
                     col = Coloring.getColor(m22(i), m22min, m22max, False)
-                    explel = Coloring.getColorBarPosition(m22(i), m22min, m22max, False)
+                    barPosition = Coloring.getColorBarPosition(m22(i), m22min, m22max, False)
 
                 ElseIf systematicFEMmodel3D.SlabFEMresults = 8 Then
                     col = Coloring.getColor(Reaction(i), Recmin, Recmax, False)
-                    explel = Coloring.getColorBarPosition(Reaction(i), Recmin, Recmax, False)
+                    barPosition = Coloring.getColorBarPosition(Reaction(i), Recmin, Recmax, False)
                 ElseIf systematicFEMmodel3D.SlabFEMresults = 9 Then
                     col = Coloring.getColor(Rx(i), Rxmin, Rxmax, False)
-                    explel = Coloring.getColorBarPosition(Rx(i), Rxmin, Rxmax, False)
+                    barPosition = Coloring.getColorBarPosition(Rx(i), Rxmin, Rxmax, False)
                 ElseIf systematicFEMmodel3D.SlabFEMresults = 10 Then
                     col = Coloring.getColor(Ry(i), Rymin, Rymax, False)
-                    explel = Coloring.getColorBarPosition(Ry(i), Rymin, Rymax, False)
+                    barPosition = Coloring.getColorBarPosition(Ry(i), Rymin, Rymax, False)
                 ElseIf systematicFEMmodel3D.SlabFEMresults = 11 Then
                     col = Coloring.getColor(Rz(i), Rzmin, Rzmax, False)
-                    explel = Coloring.getColorBarPosition(Rz(i), Rzmin, Rzmax, False)
+                    barPosition = Coloring.getColorBarPosition(Rz(i), Rzmin, Rzmax, False)
                 Else
                     col = Color.LightGray
-                    explel = 0
+                    barPosition = 0
                 End If
                 ' The vertex colour is fixed at 1, 1, 1, and the result value reaches the display
                 ' only through the texture coordinate.
@@ -108,7 +108,7 @@ Partial Module MOD_PileCapResults
                 ' The position is clamped to 0.01..0.99 so the lookup stays inside the colour bar,
                 ' away from its ends. A value of 1.2 becomes 0.99 and -0.3 becomes 0.01. The Else
                 ' branch's 0 lands on 0.01.
-                PlotObject.texcoords(l) = Math.Min(Math.Max(explel, 0.01), 0.99)
+                PlotObject.texcoords(l) = Math.Min(Math.Max(barPosition, 0.01), 0.99)
                 ' There are two texture coordinates per vertex, and the second one is always 1.
                 PlotObject.texcoords(l + 1) = 1
                 ctr = ctr + 3
@@ -119,48 +119,48 @@ Partial Module MOD_PileCapResults
             ' begin at 2 * SlabNodes.Count and 3 * SlabNodes.Count.
             For i = 0 To SlabNodes.Count - 1
                 Dim col As Color
-                Dim explel As Double
+                Dim barPosition As Double
                 If systematicFEMmodel3D.SlabFEMresults = 1 Then
                     col = Coloring.getColor(Dx(i), Dxmin, Dxmax, False)
-                    explel = Coloring.getColorBarPosition(Dx(i), Dxmin, Dxmax, False)
+                    barPosition = Coloring.getColorBarPosition(Dx(i), Dxmin, Dxmax, False)
                 ElseIf systematicFEMmodel3D.SlabFEMresults = 2 Then
                     col = Coloring.getColor(Dy(i), Dymin, Dymax, False)
-                    explel = Coloring.getColorBarPosition(Dy(i), Dymin, Dymax, False)
+                    barPosition = Coloring.getColorBarPosition(Dy(i), Dymin, Dymax, False)
                 ElseIf systematicFEMmodel3D.SlabFEMresults = 3 Then
                     col = Coloring.getColor(Dz(i), Dzmin, Dzmax, True)
-                    explel = Coloring.getColorBarPosition(Dz(i), Dzmin, Dzmax, True)
+                    barPosition = Coloring.getColorBarPosition(Dz(i), Dzmin, Dzmax, True)
                 ElseIf systematicFEMmodel3D.SlabFEMresults = 4 Then
                     col = Coloring.getColor(q1(i), q1min, q1max, False)
-                    explel = Coloring.getColorBarPosition(q1(i), q1min, q1max, False)
+                    barPosition = Coloring.getColorBarPosition(q1(i), q1min, q1max, False)
                 ElseIf systematicFEMmodel3D.SlabFEMresults = 5 Then
                     col = Coloring.getColor(q2(i), q2min, q2max, False)
-                    explel = Coloring.getColorBarPosition(q2(i), q2min, q2max, False)
+                    barPosition = Coloring.getColorBarPosition(q2(i), q2min, q2max, False)
                 ElseIf systematicFEMmodel3D.SlabFEMresults = 6 Then
                     col = Coloring.getColor(m11(i), m11min, m11max, False)
-                    explel = Coloring.getColorBarPosition(m11(i), m11min, m11max, False)
+                    barPosition = Coloring.getColorBarPosition(m11(i), m11min, m11max, False)
                 ElseIf systematicFEMmodel3D.SlabFEMresults = 7 Then
                     col = Coloring.getColor(m22(i), m22min, m22max, False)
-                    explel = Coloring.getColorBarPosition(m22(i), m22min, m22max, False)
+                    barPosition = Coloring.getColorBarPosition(m22(i), m22min, m22max, False)
                 ElseIf systematicFEMmodel3D.SlabFEMresults = 8 Then
                     col = Coloring.getColor(Reaction(i), Recmin, Recmax, False)
-                    explel = Coloring.getColorBarPosition(Reaction(i), Recmin, Recmax, False)
+                    barPosition = Coloring.getColorBarPosition(Reaction(i), Recmin, Recmax, False)
                 ElseIf systematicFEMmodel3D.SlabFEMresults = 9 Then
                     col = Coloring.getColor(Rx(i), Rxmin, Rxmax, False)
-                    explel = Coloring.getColorBarPosition(Rx(i), Rxmin, Rxmax, False)
+                    barPosition = Coloring.getColorBarPosition(Rx(i), Rxmin, Rxmax, False)
                 ElseIf systematicFEMmodel3D.SlabFEMresults = 10 Then
                     col = Coloring.getColor(Ry(i), Rymin, Rymax, False)
-                    explel = Coloring.getColorBarPosition(Ry(i), Rymin, Rymax, False)
+                    barPosition = Coloring.getColorBarPosition(Ry(i), Rymin, Rymax, False)
                 ElseIf systematicFEMmodel3D.SlabFEMresults = 11 Then
                     col = Coloring.getColor(Rz(i), Rzmin, Rzmax, False)
-                    explel = Coloring.getColorBarPosition(Rz(i), Rzmin, Rzmax, False)
+                    barPosition = Coloring.getColorBarPosition(Rz(i), Rzmin, Rzmax, False)
                 Else
                     col = Color.LightGray
-                    explel = 0
+                    barPosition = 0
                 End If
                 PlotObject.colors(ctr) = 1
                 PlotObject.colors(ctr + 1) = 1
                 PlotObject.colors(ctr + 2) = 1
-                PlotObject.texcoords(l) = Math.Min(Math.Max(explel, 0.01), 0.99)
+                PlotObject.texcoords(l) = Math.Min(Math.Max(barPosition, 0.01), 0.99)
                 PlotObject.texcoords(l + 1) = 1
                 ctr = ctr + 3
                 l = l + 2
