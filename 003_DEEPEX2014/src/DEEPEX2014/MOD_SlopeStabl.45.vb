@@ -310,7 +310,7 @@ SkipIntersection:
 
       Dim i1 As Integer
       Dim ix3 As Integer
-      Dim dalf As Double
+      Dim SFuAtXi1 As Double
       Dim rUnit As Double
       Dim ConvL As Double
 
@@ -341,24 +341,24 @@ SkipIntersection:
       Else
 
         ix3 = Xi.GetUpperBound(0)
-        ' dalf is the value of SFu at Xi1, and iIntNail is the matching point index. If the point
+        ' SFuAtXi1 is the value of SFu at Xi1, and iIntNail is the matching point index. If the point
         ' is not found, the function returns 0.
-        Dim FoundB As Boolean = Find_VALatX(Xi, SFu, MyN, Xi1, dalf, iIntNail)
+        Dim FoundB As Boolean = Find_VALatX(Xi, SFu, MyN, Xi1, SFuAtXi1, iIntNail)
         If FoundB = False Then Exit Function
         If iIntNail < 0 Then Exit Function
         If ExamineInternal = False Then
           'Calculate Nail capacity due to Actual tension (corresponding to point N and X1,Z1
           If X >= X2 Then
             If DR_Side <= 0 Then
-              ReturnNailCapTN = dalf
+              ReturnNailCapTN = SFuAtXi1
             Else
-              ReturnNailCapTN = (SFu(0, MyN) - dalf)
+              ReturnNailCapTN = (SFu(0, MyN) - SFuAtXi1)
             End If
           Else
             If DR_Side <= 0 Then
-              ReturnNailCapTN = SFu(0, MyN) - dalf
+              ReturnNailCapTN = SFu(0, MyN) - SFuAtXi1
             Else
-              ReturnNailCapTN = dalf
+              ReturnNailCapTN = SFuAtXi1
             End If
           End If
         Else
@@ -377,11 +377,11 @@ SkipIntersection:
           'Calculate Nail capacity due to Actual tension (corresponding to point N and X1, Z1
           If X >= X2 Then
             If DR_Side <= 0 Then
-              ReturnNailCapTN = Min(dalf, T_Interface + SFu(0, MyN) - dalf)
+              ReturnNailCapTN = Min(SFuAtXi1, T_Interface + SFu(0, MyN) - SFuAtXi1)
             Else
             End If
           Else
-            ReturnNailCapTN = Min(dalf, T_Interface + SFu(0, MyN) - dalf)
+            ReturnNailCapTN = Min(SFuAtXi1, T_Interface + SFu(0, MyN) - SFuAtXi1)
           End If
         End If
 
