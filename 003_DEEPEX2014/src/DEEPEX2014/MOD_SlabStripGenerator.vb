@@ -1847,7 +1847,7 @@ Module MOD_SlabStripGenerator
             F.GeneratePathPTS(xu, yu, True, True)
             For i = 0 To F.IsActive.GetUpperBound(0)
                 Dim out As New MOD_SlabStrip.PunchingShearStageResults
-                Dim outub As New MOD_SlabStrip.PunchingShearStageResults
+                Dim outTension As New MOD_SlabStrip.PunchingShearStageResults
                 out.MyN = i
                 Dim iPILE = -1
                 For Each p In F.Piles
@@ -1861,13 +1861,13 @@ Module MOD_SlabStripGenerator
                         If p.UseHeaderPlate Then
                             Dim ou As New MOD_SlabStrip.PunchingShearPerimeter
                             ou = GenerateInitialPunchingZone(p, F.T, xu, yu, DS.ProjectInfo, F, iPILE, i, True)
-                            outub.Cases.Add(ou)
+                            outTension.Cases.Add(ou)
                         End If
                     End If
 
                 Next
                 F.PunchingResults.StageRes.Add(out)
-                F.PunchingResults.StageResTension.Add(outub)
+                F.PunchingResults.StageResTension.Add(outTension)
             Next
         End Sub
 
