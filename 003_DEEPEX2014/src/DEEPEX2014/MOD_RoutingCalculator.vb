@@ -439,9 +439,9 @@ Public Module MOD_RoutingCalculator
                     Dim pPOI As New PointOfInterest
                     pPOI.PT.X = ST.X
                     pPOI.PT.Y = ST.Y
-                    Dim sgpn As NODE = GetProjectLatLongFrom(P3, pPOI.PT)
-                    pPOI.LAT = sgpn.Y
-                    pPOI.LNG = sgpn.X
+                    Dim latLong As NODE = GetProjectLatLongFrom(P3, pPOI.PT)
+                    pPOI.LAT = latLong.Y
+                    pPOI.LNG = latLong.X
                     pPOI.OWNER_TAG = p.Tag
                     pPOI.OWNER_TYPE = 1  'set owner as perimeter
                     OUT.Add(pPOI)
@@ -469,9 +469,9 @@ Public Module MOD_RoutingCalculator
                     poi.PT.Y = u.PointOfRef.Y
                 End If
 
-                Dim sgpn As NODE = GetProjectLatLongFrom(P3, poi.PT)
-                poi.LAT = sgpn.Y
-                poi.LNG = sgpn.X
+                Dim latLong As NODE = GetProjectLatLongFrom(P3, poi.PT)
+                poi.LAT = latLong.Y
+                poi.LNG = latLong.X
                 poi.OWNER_TAG = s.TAG
                 poi.OWNER_TYPE = 0  'makes owner subway line
                 OUT.Add(poi)
