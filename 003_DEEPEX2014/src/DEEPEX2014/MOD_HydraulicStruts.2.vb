@@ -83,7 +83,7 @@ Partial Module MOD_HydraulicStruts
                 Me.JackType = GetTextToCharNew(e, n, DIVS)
                 Me.DhydInner = CDbl(GetTextToCharNew(e, n))
             Else
-                Me.JackType = 0
+                Me.JackType = JackType_Hydraulic
                 ' For older files the inner jack diameter is taken as 90% of the outer one, e.g.
                 ' Dhydraulic 200 gives DhydInner 180, rounded to MyI.RoundDX places.
                 Me.DhydInner = Math.Round(Me.Dhydraulic * 0.9, MyI.RoundDX)
