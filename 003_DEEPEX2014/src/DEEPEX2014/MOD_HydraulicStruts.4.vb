@@ -282,7 +282,7 @@ Partial Module MOD_HydraulicStruts
             ' Both outlines are already in MyGRP. Fills go first, with the hatch over the cylinder
             ' fill when JackType = 1, and outlines go last so no fill covers an edge.
             g.FillPath(MyBR, MyGRP1)
-            If JackType = 1 Then
+            If JackType = JackType_Mechanical Then
                 Dim hb As New HatchBrush(HatchStyle.LightUpwardDiagonal, Color.LightGray, Color.Gray)
                 g.FillPath(hb, MyGRP1)
                 hb.Dispose()
