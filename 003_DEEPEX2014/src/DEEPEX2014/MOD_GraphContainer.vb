@@ -33,7 +33,7 @@ Public Module MOD_GraphContainer
         ''' <summary>
         ''' Holds one of the DateRange_ constants. GetStartDate and GetEndDate read it.
         ''' </summary>
-        Public DateRangeType As Integer = 0
+        Public DateRangeType As Integer = DateRange_ALL
 
         Public Const DateRange_ALL As Integer = 0
         Public Const DateRange_User As Integer = 1
