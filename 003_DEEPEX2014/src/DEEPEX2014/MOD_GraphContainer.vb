@@ -49,7 +49,7 @@ Public Module MOD_GraphContainer
         ''' <summary>
         ''' Holds AxisAuto or AxisManualLimits.
         ''' </summary>
-        Public YaxisLimitType As Integer = 0
+        Public YaxisLimitType As Integer = AxisAuto
         Public Const AxisAuto As Integer = 0
         Public Const AxisManualLimits As Integer = 1
 
