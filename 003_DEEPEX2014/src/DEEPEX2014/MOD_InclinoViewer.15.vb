@@ -281,7 +281,7 @@ Partial Module MOD_InclinoViewer
                     TXMLT.WriteElementString("MaxDX", CStr(W.MaxDX))
                     TXMLT.WriteElementString("MaxDXperDay", CStr(W.MaxDXperday))
                     TXMLT.WriteElementString("Describe", W.Describe)
-                    TXMLT.WriteElementString("Color", CStr(W.MyColor.ToArgb.ToString))
+                    TXMLT.WriteElementString("Color", W.MyColor.ToArgb.ToString)
 
                     TXMLT.WriteEndElement()
                 Next
@@ -358,7 +358,7 @@ Partial Module MOD_InclinoViewer
                     w.WriteElementString("MaxDX", CStr(WLevel.MaxDX))
                     w.WriteElementString("MaxDXperDay", CStr(WLevel.MaxDXperday))
                     w.WriteElementString("Describe", WLevel.Describe)
-                    w.WriteElementString("Color", CStr(WLevel.MyColor.ToArgb.ToString))
+                    w.WriteElementString("Color", WLevel.MyColor.ToArgb.ToString)
 
                     w.WriteEndElement()
                 Next
