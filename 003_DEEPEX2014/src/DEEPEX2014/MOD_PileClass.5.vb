@@ -98,76 +98,74 @@ Partial Module MOD_PileClass
                             ' At station 1 the peak is labelled only if it also exceeds the end
                             ' value at station 0.
                             If (i <> 1) Or Math.Abs(VALI(i)) > Math.Abs(VALJ(i - 1)) Then
-                                X1 = Yo + (MyG.Ymax - W.Z(i)) * yScale + Offset * Math.Sin(Ang) * yScale
-                                ' Here X1 holds the vertical pixel and Y1 the horizontal one,
-                                ' which is why DrawString takes them in swapped order.
-                                Y1 = Xo + (W.X(i) - MyG.Xmin) * xScale - VALI(i) * SCLDraw - Offset * xScale * Math.Cos(Ang)
+                                Y1 = Yo + (MyG.Ymax - W.Z(i)) * yScale + Offset * Math.Sin(Ang) * yScale
+                                X1 = Xo + (W.X(i) - MyG.Xmin) * xScale - VALI(i) * SCLDraw - Offset * xScale * Math.Cos(Ang)
                                 S = Math.Round(VALI(i), iR) & MyUnit
-                                g.DrawString(S, MyFontSmall, Brushes.Black, Y1, X1)
+                                g.DrawString(S, MyFontSmall, Brushes.Black, X1, Y1)
                             End If
                             OptAtLeastOne = True
                         End If
                     Next
                     If OptAtLeastOne = False Then
                         i = 0
-                        X1 = Yo + (MyG.Ymax - W.Z(i)) * yScale + Offset * Math.Sin(Ang) * yScale
-                        Y1 = Xo + (W.X(i) - MyG.Xmin) * xScale - VALJ(i) * SCLDraw - Offset * xScale * Math.Cos(Ang)
+                        Y1 = Yo + (MyG.Ymax - W.Z(i)) * yScale + Offset * Math.Sin(Ang) * yScale
+                        X1 = Xo + (W.X(i) - MyG.Xmin) * xScale - VALJ(i) * SCLDraw - Offset * xScale * Math.Cos(Ang)
                         ' The start value is labelled only when nonzero and at least as large in
                         ' size as VALI(1).
                         If VALJ(i) <> 0 And Math.Abs(VALJ(0)) >= Math.Abs(VALI(1)) Then
                             S = Math.Round(VALJ(i), iR) & MyUnit
-                            g.DrawString(S, MyFontSmall, Brushes.Black, Y1, X1)
+                            g.DrawString(S, MyFontSmall, Brushes.Black, X1, Y1)
                         End If
 
                         i = imax
-                        X1 = Yo + (MyG.Ymax - W.Z(i)) * yScale + Offset * Math.Sin(Ang) * yScale
-                        Y1 = Xo + (W.X(i) - MyG.Xmin) * xScale - VALJ(i) * SCLDraw - Offset * xScale * Math.Cos(Ang)
+                        Y1 = Yo + (MyG.Ymax - W.Z(i)) * yScale + Offset * Math.Sin(Ang) * yScale
+                        X1 = Xo + (W.X(i) - MyG.Xmin) * xScale - VALJ(i) * SCLDraw - Offset * xScale * Math.Cos(Ang)
                         If VALJ(i) <> 0 Then
                             S = Math.Round(VALJ(i), iR) & MyUnit
-                            g.DrawString(S, MyFontSmall, Brushes.Black, Y1, X1)
+                            g.DrawString(S, MyFontSmall, Brushes.Black, X1, Y1)
                         End If
                     Else
                         If VALI(0) <> 0 Then
                             i = 0
-                            X1 = Yo + (MyG.Ymax - W.Z(i)) * yScale + Offset * Math.Sin(Ang) * yScale
-                            Y1 = Xo + (W.X(i) - MyG.Xmin) * xScale - VALJ(i) * SCLDraw - Offset * xScale * Math.Cos(Ang)
+                            Y1 = Yo + (MyG.Ymax - W.Z(i)) * yScale + Offset * Math.Sin(Ang) * yScale
+                            X1 = Xo + (W.X(i) - MyG.Xmin) * xScale - VALJ(i) * SCLDraw - Offset * xScale * Math.Cos(Ang)
                             S = Math.Round(VALJ(i), iR) & MyUnit
-                            g.DrawString(S, MyFontSmall, Brushes.Black, Y1, X1)
+                            g.DrawString(S, MyFontSmall, Brushes.Black, X1, Y1)
                         End If
                         i = imax
-                        X1 = Yo + (MyG.Ymax - W.Z(i)) * yScale + Offset * Math.Sin(Ang) * yScale
-                        Y1 = Xo + (W.X(i) - MyG.Xmin) * xScale - VALJ(i) * SCLDraw - Offset * xScale * Math.Cos(Ang)
+                        Y1 = Yo + (MyG.Ymax - W.Z(i)) * yScale + Offset * Math.Sin(Ang) * yScale
+                        X1 = Xo + (W.X(i) - MyG.Xmin) * xScale - VALJ(i) * SCLDraw - Offset * xScale * Math.Cos(Ang)
                         If VALJ(i) <> 0 Then
                             S = Math.Round(VALJ(i), iR) & MyUnit
-                            g.DrawString(S, MyFontSmall, Brushes.Black, Y1, X1)
+                            g.DrawString(S, MyFontSmall, Brushes.Black, X1, Y1)
                         End If
                     End If
                 Else
                     ' In switch mode, the start label shows VALJ and the end label shows VALI.
                     ' Interior stations get both values wherever they differ.
                     i = 0
-                    X1 = Yo + (MyG.Ymax - W.Z(i)) * yScale + Offset * Math.Sin(Ang) * yScale
-                    Y1 = Xo + (W.X(i) - MyG.Xmin) * xScale - VALJ(i) * SCLDraw - Offset * xScale * Math.Cos(Ang)
+                    Y1 = Yo + (MyG.Ymax - W.Z(i)) * yScale + Offset * Math.Sin(Ang) * yScale
+                    X1 = Xo + (W.X(i) - MyG.Xmin) * xScale - VALJ(i) * SCLDraw - Offset * xScale * Math.Cos(Ang)
                     S = Math.Round(VALJ(i), iR) & MyUnit
-                    g.DrawString(S, MyFontSmall, Brushes.Black, Y1, X1)
+                    g.DrawString(S, MyFontSmall, Brushes.Black, X1, Y1)
                     For i = 1 To imax - 1
                         If VALI(i) <> VALJ(i) Then
-                            X1 = Yo + (MyG.Ymax - W.Z(i)) * yScale + Offset * Math.Sin(Ang) * yScale
-                            Y1 = Xo + (W.X(i) - MyG.Xmin) * xScale - VALI(i) * SCLDraw - Offset * xScale * Math.Cos(Ang)
+                            Y1 = Yo + (MyG.Ymax - W.Z(i)) * yScale + Offset * Math.Sin(Ang) * yScale
+                            X1 = Xo + (W.X(i) - MyG.Xmin) * xScale - VALI(i) * SCLDraw - Offset * xScale * Math.Cos(Ang)
                             S = Math.Round(VALI(i), iR) & MyUnit
-                            g.DrawString(S, MyFontSmall, Brushes.Black, Y1, X1)
+                            g.DrawString(S, MyFontSmall, Brushes.Black, X1, Y1)
 
-                            X1 = Yo + (MyG.Ymax - W.Z(i)) * yScale + Offset * Math.Sin(Ang) * yScale
-                            Y1 = Xo + (W.X(i) - MyG.Xmin) * xScale - VALJ(i) * SCLDraw - Offset * xScale * Math.Cos(Ang)
+                            Y1 = Yo + (MyG.Ymax - W.Z(i)) * yScale + Offset * Math.Sin(Ang) * yScale
+                            X1 = Xo + (W.X(i) - MyG.Xmin) * xScale - VALJ(i) * SCLDraw - Offset * xScale * Math.Cos(Ang)
                             S = Math.Round(VALJ(i), iR) & MyUnit
-                            g.DrawString(S, MyFontSmall, Brushes.Black, Y1, X1)
+                            g.DrawString(S, MyFontSmall, Brushes.Black, X1, Y1)
                         End If
                     Next
                     i = imax
-                    X1 = Yo + (MyG.Ymax - W.Z(i)) * yScale + Offset * Math.Sin(Ang) * yScale
-                    Y1 = Xo + (W.X(i) - MyG.Xmin) * xScale - VALI(i) * SCLDraw - Offset * xScale * Math.Cos(Ang)
+                    Y1 = Yo + (MyG.Ymax - W.Z(i)) * yScale + Offset * Math.Sin(Ang) * yScale
+                    X1 = Xo + (W.X(i) - MyG.Xmin) * xScale - VALI(i) * SCLDraw - Offset * xScale * Math.Cos(Ang)
                     S = Math.Round(VALI(i), iR) & MyUnit
-                    g.DrawString(S, MyFontSmall, Brushes.Black, Y1, X1)
+                    g.DrawString(S, MyFontSmall, Brushes.Black, X1, Y1)
 
                 End If
             Catch ex As Exception
