@@ -169,7 +169,7 @@ Partial Module MOD_RT_WALL
         ' Any exception, for example a line whose xDir is Nothing, ends drawing for all remaining
         ' lines with no message.
         Try
-            Dim xi, xj, xk, yi As Integer
+            Dim xi, yk, xk, yi As Integer
             xi = h : yi = w
 
             For z = 0 To R.RL.GetUpperBound(0)
@@ -194,11 +194,10 @@ Partial Module MOD_RT_WALL
                     For i = 1 To R.RL(z).np
                         If R.RL(z).xDir(i) <> 0 Then
                             LateralSurcharge_number = LateralSurcharge_number + 1
-                            ' Here xj holds the screen y and xk the screen x.
-                            xj = Yo + (MyG.Ymax - R.RL(z).yp(i)) * SCLY
+                            yk = Yo + (MyG.Ymax - R.RL(z).yp(i)) * SCLY
                             xk = Xo + (R.RL(z).xp(i) - MyG.Xmin) * SCLX - Math.Abs(R.RL(z).qx(i, MyN)) * SCLDraw * R.RL(z).xDir(i)
-                            g.DrawLine(myPen, xi, yi, xk, xj)
-                            xi = xk : yi = xj
+                            g.DrawLine(myPen, xi, yi, xk, yk)
+                            xi = xk : yi = yk
                             If LateralSurcharge_number = AnchorsArrow_Draw Then  'TO DRAW VALUES OF SX
                                 h = Xo + (R.RL(z).xp(i) - MyG.Xmin) * SCLX
                                 w = yi
@@ -241,10 +240,10 @@ Partial Module MOD_RT_WALL
                     For i = 1 To R.RL(z).np
                         If R.RL(z).xDir(i) <> 0 Then
                             LateralSurcharge_number = LateralSurcharge_number + 1
-                            xj = Yo + (MyG.Ymax - R.RL(z).yp(i)) * SCLY
+                            yk = Yo + (MyG.Ymax - R.RL(z).yp(i)) * SCLY
                             xk = Xo + (R.RL(z).xp(i) - MyG.Xmin) * SCLX - Math.Abs(R.RL(z).qx(i, MyN)) * SCLDraw * R.RL(z).xDir(i)
-                            g.DrawLine(myPen, xi, yi, xk, xj)
-                            xi = xk : yi = xj
+                            g.DrawLine(myPen, xi, yi, xk, yk)
+                            xi = xk : yi = yk
                             If LateralSurcharge_number = AnchorsArrow_Draw Then  'TO DRAW VALUES OF SX
                                 h = Xo + (R.RL(z).xp(i) - MyG.Xmin) * SCLX
                                 w = yi
