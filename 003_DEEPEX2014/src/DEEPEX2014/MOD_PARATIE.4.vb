@@ -320,15 +320,15 @@ Partial Module MOD_PARATIE
                 'derived Kpc as Paratie variable
                 'FrCalcCV = ATAN(TAN(FRcv0)/FS_Fr)* 180/PI
                 Dim FRPCALC As Double = Math.Round(Math.Atan(Math.Tan(FRcv0) / F_FR) * 180 / Math.PI, 3)
-                ' This holds the factored constant-volume angle converted to radians, whatever its
-                ' name suggests. It drives both the KpCV and KaCV ratios below.
-                Dim KoverPassiveStrain As Double = FRPCALC * Math.PI / 180
+                ' This holds the factored constant-volume angle converted to radians. It drives both
+                ' the KpCV and KaCV ratios below.
+                Dim FrCalcCVRad As Double = FRPCALC * Math.PI / 180
                 Dim KpCacalcV As Double     'sets resistance side
                 Dim KaCacalcV As Double
 
                 If Auto_SoilKP_Caquot = False Then
                     '#ratio method
-                    EARTHSTRENGTHCACLC = (1 + Math.Sin(KoverPassiveStrain)) / (1 - Math.Sin(KoverPassiveStrain)) /
+                    EARTHSTRENGTHCACLC = (1 + Math.Sin(FrCalcCVRad)) / (1 - Math.Sin(FrCalcCVRad)) /
                     ((1 + Math.Sin(FRcv0)) / (1 - Math.Sin(FRcv0)))
                     KpCacalcV = SL.KpCV * Math.Round(EARTHSTRENGTHCACLC, 4)
                     KpCacalcV *= 1 / F_Res
@@ -340,15 +340,15 @@ Partial Module MOD_PARATIE
                     Dim B01 As Double = 0.0#
                     Dim KACV01 As Boolean = True
                     Dim KP01 As Boolean = True
-                    EARTHSTRENGTHCACLC = Kp_ButteeTable(a01, B01, KoverPassiveStrain, KACV01, KP01)
+                    EARTHSTRENGTHCACLC = Kp_ButteeTable(a01, B01, FrCalcCVRad, KACV01, KP01)
                     KpCacalcV = EARTHSTRENGTHCACLC
                     KpCacalcV *= 1 / F_Res
-                    OUTCalc &= "*AutoCalculate KpCVcalc= (1 / Fres) x KpCV Caquot (" & KoverPassiveStrain & " = " & Math.Round(KpCacalcV, 3) & vbCrLf
+                    OUTCalc &= "*AutoCalculate KpCVcalc= (1 / Fres) x KpCV Caquot (" & FrCalcCVRad & " = " & Math.Round(KpCacalcV, 3) & vbCrLf
                 End If
                 KpCacalcV = Math.Round(KpCacalcV, 4)
 
 
-                EARTHSTRENGTHCACLC = (1 - Math.Sin(KoverPassiveStrain)) / (1 + Math.Sin(KoverPassiveStrain)) /
+                EARTHSTRENGTHCACLC = (1 - Math.Sin(FrCalcCVRad)) / (1 + Math.Sin(FrCalcCVRad)) /
                 ((1 - Math.Sin(FRcv0)) / (1 + Math.Sin(FRcv0)))
                 ' The constant-volume Ka follows the same pattern as the peak Ka: the Rankine
                 ' ratio at the reduced cv angle, times F_DriveEarth.
