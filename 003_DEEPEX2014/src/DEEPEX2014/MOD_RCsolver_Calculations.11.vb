@@ -80,8 +80,8 @@ Partial Module MOD_RCsolver_Calculations
         Sub Calculate_Slab_longitudinal_As_req(ByRef MyCE As Slab_RC, ByRef MyXML As MyXML_Result, ByRef MyCode As ConcreteCode, ByRef RebarSteel() As StructuralMaterial, ByRef MyI As ProjectInformation)
 
             ' This value comes from the ConcreteCodes entry at CurrentConcreteCode, not from
-            ' MyCode, so both must refer to the same code. It holds gConc despite its name.
-            Dim Fc As Double = MOD_Concrete.ConcreteCodes(CurrentConcreteCode).gConc
+            ' MyCode, so both must refer to the same code.
+            Dim gConc As Double = MOD_Concrete.ConcreteCodes(CurrentConcreteCode).gConc
 
             Try
 
@@ -91,7 +91,7 @@ Partial Module MOD_RCsolver_Calculations
                 ' reinforcement results.
                 Create_input_data_string_for_Single_Slab(MyCE, MyI, MyXML, MyCode)
 
-                Calculate_Provided_Reinf_slabs(MyCE, Calc_progress_S_Slab, Fc, MyI, MyXML, MyCode, RebarSteel)
+                Calculate_Provided_Reinf_slabs(MyCE, Calc_progress_S_Slab, gConc, MyI, MyXML, MyCode, RebarSteel)
 
                 Dim DoShear As Boolean = True
 
