@@ -1555,15 +1555,15 @@ Module MOD_Slope3D
                 Dim normalStressRight As Double = slice.sveL - waterPressureRight
                 If normalStressRight < 0 Then normalStressRight = 0
                 ' Calculate soil strengths - Compute the strength using cohesion and friction
-                Dim cohesionLeft As Double = soilAtLeft.c + (normalStressLeft * Math.Tan(soilAtLeft.FR * Math.PI / 180.0))
-                ' Despite the name, this is full shear strength, c + sigma' x tan(phi), with FR in
+                Dim strengthLeft As Double = soilAtLeft.c + (normalStressLeft * Math.Tan(soilAtLeft.FR * Math.PI / 180.0))
+                ' This is full shear strength, c + sigma' x tan(phi), with FR in
                 ' degrees.
-                Dim cohesionRight As Double = soilAtRight.c + (normalStressRight * Math.Tan(soilAtRight.FR * Math.PI / 180.0))
+                Dim strengthRight As Double = soilAtRight.c + (normalStressRight * Math.Tan(soilAtRight.FR * Math.PI / 180.0))
                 ' Calculate resistance force
-                Dim resistanceLeft As Double = cohesionLeft * areaLeft * (heightLeft / 2)
+                Dim resistanceLeft As Double = strengthLeft * areaLeft * (heightLeft / 2)
                 ' Strength times face area times half the face height. Example: strength 20 on a 3
                 ' x 2 face gives 20 x 6 x 1.5 = 180.
-                Dim resistanceRight As Double = cohesionRight * areaRight * (heightRight / 2)
+                Dim resistanceRight As Double = strengthRight * areaRight * (heightRight / 2)
                 ' Add to total
                 sideResistance += resistanceLeft + resistanceRight
             Next
