@@ -180,9 +180,9 @@ Partial Module MOD_SlopeStabl
             Dim FScode As Integer = UserSoilCodeIndex
             Dim MinimumRequiredFS As Double = DS.Staging(0).S(MyN).MSE_LEMmob_FS
             Dim lastSupportIndex As Integer = SupportsToMoblize.Count - 1
-            ' Despite its name, WallIndex holds the DR_Side of the last listed support's wall. Its
+            ' WallDR_Side holds the DR_Side of the last listed support's wall. Its
             ' sign picks the side being searched and the direction of the X scan.
-            Dim WallIndex As Integer = DS.Staging(DS.Supports(SupportsToMoblize(lastSupportIndex)).WallIndex).S(MyN).DR_Side
+            Dim WallDR_Side As Integer = DS.Staging(DS.Supports(SupportsToMoblize(lastSupportIndex)).WallIndex).S(MyN).DR_Side
 
             'Define out of plane 
             Dim TempSlidingSurface = New SlidingSurface()
@@ -218,7 +218,7 @@ Partial Module MOD_SlopeStabl
             Dim BeyondX As Double
             ' The scan extends past the farthest reinforcement end by the wall's active height.
             ' With top 10, bottom 0 and MostLEx -20, BeyondX is -30.
-            If WallIndex <= 0 Then
+            If WallDR_Side <= 0 Then
                 BeyondX = MostLEx - (WLtop - WLBOT)
             Else
                 BeyondX = MostREX + (WLtop - WLBOT)
@@ -284,7 +284,7 @@ Partial Module MOD_SlopeStabl
 
                 Dim XstartA As Double = Xplot + hhh
 
-                If WallIndex <= 0 Then
+                If WallDR_Side <= 0 Then
                     Dim LSide_EL As Double = DS.Staging(WIndex).S(MyN).GetSurfaceELleft()
                     Dim Dz As Double = LSide_EL - MaxWallDepth
                     ' The start is pushed off the surface edge by hhh plus 10% of the drop to the
@@ -300,7 +300,7 @@ Partial Module MOD_SlopeStabl
                 End If
                 Dim XendA As Double = BeyondX
 
-                Dim dXx As Double = WallIndex * hhh
+                Dim dXx As Double = WallDR_Side * hhh
                 ' The step is DR_Side times hhh, so the scan walks from the wall face toward
                 ' BeyondX on either side. For example, DR_Side -1 with hhh 0.5 steps XX by -0.5.
                 For XX As Double = XstartA To XendA Step dXx
@@ -309,7 +309,7 @@ Partial Module MOD_SlopeStabl
                     For Each cDeltaR In X_Deltas
 
                         Dim TipWedgeSlidingSurfce = New SlidingSurface
-                        TipWedgeSlidingSurfce.DR_Side = WallIndex
+                        TipWedgeSlidingSurfce.DR_Side = WallDR_Side
 
                         Dim SlopeSlpTip = New SlopePoint
 
@@ -330,7 +330,7 @@ Partial Module MOD_SlopeStabl
                                 ' line.
                                 Dim DirAng As Double = FindAnglefromX(Xplot, MaxWallDepth, XX, YY)
 
-                                If WallIndex <= 0 Then
+                                If WallDR_Side <= 0 Then
                                     DirAng -= PI / 2
                                 Else
                                     DirAng += PI / 2
@@ -367,14 +367,14 @@ Partial Module MOD_SlopeStabl
                                     ' of 6 and DX 5, DX becomes 2.
                                     SearchSingleR.DX = Math.Min(DS.SlopeSR(0).DX, Math.Abs(XX - Xplot) / 3)
 
-                                    TipWedgeSlidingSurfce.DR_Side = WallIndex
+                                    TipWedgeSlidingSurfce.DR_Side = WallDR_Side
 
                                     ' H and L are the ground and tip elevations at the left and
                                     ' right X bounds passed below. They swap when the scan runs to
                                     ' the right of the wall.
                                     Dim H As Double = YY
                                     Dim L As Double = MaxWallDepth
-                                    If WallIndex > 0 Then
+                                    If WallDR_Side > 0 Then
                                         H = MaxWallDepth
                                         L = YY
                                     End If
@@ -386,7 +386,7 @@ Partial Module MOD_SlopeStabl
                                     Try
                                         SearchID += 1
 
-                                        TipWedgeSlidingSurfce.AnalyzeSlopeStabilityCaseMSE_LE(MyN, DS, tempUserCode, WallIndex,
+                                        TipWedgeSlidingSurfce.AnalyzeSlopeStabilityCaseMSE_LE(MyN, DS, tempUserCode, WallDR_Side,
                                                                                               MyB, MySoils, SearchSingleR, SlopeSlpTip,
                                                                                               r,
                                                                                               WIndex, FScode, Xground, Zground, DS.UseCustomLineMode, New Dpoint, New Dpoint,
