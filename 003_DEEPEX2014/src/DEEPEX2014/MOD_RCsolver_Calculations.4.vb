@@ -197,8 +197,8 @@ Partial Module MOD_RCsolver_Calculations
             Else
                 Dim USEIT1 As Boolean = True
                 Dim USEIT2 As Boolean = True
-                Dim ALLisNegativeM As Boolean = False
-                Dim ALLisPositiveM As Boolean = False
+                Dim AnyNegativeM As Boolean = False
+                Dim AnyPositiveM As Boolean = False
 
                 For i = 0 To NP1
                     MyOR = New MyXML_Result
@@ -218,8 +218,8 @@ Partial Module MOD_RCsolver_Calculations
                                                                P1, MyOR, OptCheckStirrupsNo, True, MSGt(i),
                                                                Mu_Top(i), CodeIndex, MREB, MCONC, MyI, False, AdditionalAmin, False)
 
-                        ' Despite the name, this turns True as soon as any one case is negative.
-                        ALLisNegativeM = True
+                        ' This turns True as soon as any one case is negative.
+                        AnyNegativeM = True
                         If OKTOP(i) = False Then
                             USEIT1 = False
                         Else
@@ -234,7 +234,7 @@ Partial Module MOD_RCsolver_Calculations
                         OKBOT(i) = ConcreteSectionDirect_Calculate_As_req(BlankS, Mstr(i), MyI, MOD_Concrete.ConcreteCodes(CodeIndex),
                                                                P1, MyOR, OptCheckStirrupsNo, False, MSGb(i),
                                                                Mu_Bot(i), CodeIndex, MREB, MCONC, MyI, False, AdditionalAmin, False)
-                        ALLisPositiveM = True
+                        AnyPositiveM = True
                         If OKBOT(i) = False Then
                             USEIT2 = False
                         Else
@@ -249,7 +249,7 @@ Partial Module MOD_RCsolver_Calculations
                 Else
                     MinTopReb = 0
                     'IF NEGATIVE CONDITIONS EXIST
-                    If ALLisNegativeM Then
+                    If AnyNegativeM Then
                         'PREPEI NA GINEI Y+/Y- ANASTROFI STO BlankS
                         'FIND ALL SR with min lembdasr
                         ReturnRequiredBarsAreaList(Ftop, False, MySizeStandard, MyRebMin, MyRebMax, MinReb, MaxReb, As1, Nc1, Dia1, 6, OptForceMinBars, MinNoBars, MaxNumberOfBars, True)
@@ -278,7 +278,7 @@ Partial Module MOD_RCsolver_Calculations
                     End If
 
                     '/ Bottom reinfrocement
-                    If ALLisPositiveM Then
+                    If AnyPositiveM Then
                         'PREPEI NA GINEI Y+/Y- ANASTROFI STO BlankS
                         ReturnRequiredBarsAreaList(Fbot, False, MySizeStandard, MyRebMin, MyRebMax, MinReb, MaxReb, As2, Nc2, Dia2, 6, OptForceMinBars, MinNoBars, MaxNumberOfBars, True)
 
