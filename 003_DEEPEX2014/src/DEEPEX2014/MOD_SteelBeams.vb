@@ -132,7 +132,7 @@ Partial Public Module MOD_SteelBeams
 
                         If IncludeOnlyChannelsB Then
 
-                            If CStr(DBtyp) = "C" Or CStr(DBtyp) = "U" Then
+                            If DBtyp = "C" Or DBtyp = "U" Then
                                 IncludeB = True
                             Else
                                 IncludeB = False
@@ -140,7 +140,7 @@ Partial Public Module MOD_SteelBeams
 
                         Else
 
-                            If CStr(DBtyp) = "C" Or CStr(DBtyp) = "U" Then
+                            If DBtyp = "C" Or DBtyp = "U" Then
                                 IncludeB = False
 
                             End If
