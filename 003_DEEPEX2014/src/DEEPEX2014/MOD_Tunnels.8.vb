@@ -555,7 +555,7 @@ Partial Module MOD_Tunnels
 		''' </summary>
 		Public Sub WriteToXML(ByRef w As XmlWriter, ByRef ID As String, Optional ByVal GENNAME As String = "TunnelInstanceStageProperties")
 			w.WriteStartElement(GENNAME)
-			w.WriteAttributeString("ID", CStr(ID))
+			w.WriteAttributeString("ID", ID)
 			w.WriteElementString("MyN", MyN)
 			w.WriteElementString("IsActive", CStr(IsActive))
 			w.WriteElementString("ModelArea", CStr(ModelArea))
