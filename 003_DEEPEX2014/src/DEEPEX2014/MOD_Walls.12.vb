@@ -128,7 +128,7 @@ Partial Module MOD_Walls
                 ofs = ofs + buff.Length + 1
 
                 buff = ModMain.GetTextToChar(e, ofs, nEND, DIVS, True)
-                W.Diaphragm(0).Rv.Name = CStr(buff)
+                W.Diaphragm(0).Rv.Name = buff
                 ofs = ofs + buff.Length + 1
 
                 buff = ModMain.GetTextToChar(e, ofs, nEND, DIVS, True)
@@ -180,7 +180,7 @@ Partial Module MOD_Walls
                 ofs = ofs + buff.Length + 1
 
                 buff = ModMain.GetTextToChar(e, ofs, nEND, DIVS, True)
-                W.Diaphragm(i).Rv.Name = CStr(buff)
+                W.Diaphragm(i).Rv.Name = buff
                 ofs = ofs + buff.Length + 1
 
                 buff = ModMain.GetTextToChar(e, ofs, nEND, DIVS, True)
