@@ -32,9 +32,9 @@ Partial Class systematicInteractor
             ' the stress fields alone.
             ko = DS.Ko_AtXYZ(0, SoilElements(i).xc, SoilElements(i).yc, Project3D.Borings, Project3D.Soils, Project3D) / SoilElements(i).KoNC
             If ko > 1 Then
-                outputfile.WriteLine("ImposedStressState" + " " + CStr(SoilElements(i).eleId) + " " + CStr(eleString) + " " + CStr(ko))
+                outputfile.WriteLine("ImposedStressState" + " " + CStr(SoilElements(i).eleId) + " " + eleString + " " + CStr(ko))
             Else
-                outputfile.WriteLine("ImposedStressState" + " " + CStr(SoilElements(i).eleId) + " " + CStr(eleString))
+                outputfile.WriteLine("ImposedStressState" + " " + CStr(SoilElements(i).eleId) + " " + eleString)
             End If
         Next
     End Sub
