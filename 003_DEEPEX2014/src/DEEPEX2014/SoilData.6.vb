@@ -372,7 +372,7 @@ Partial Public Class SoilData
         ' Setting the selection raises SelectedIndexChanged, which loads the new soil into the
         ' panel. UpdateIndexToSoils then fills the fields again from the same entry.
         SoilList1.SelectedIndex = n - 1
-        UpdateIndexToSoils(CInt(n))
+        UpdateIndexToSoils(n)
     End Sub
 
     Private Sub BTN_Clone_Click(sender As Object, e As EventArgs) Handles BTN_Clone.Click
