@@ -9,7 +9,7 @@ Partial Module MOD_Walls
     Public Function StringToWall(ByRef e As String, ByVal nST As Integer, ByRef W As Wall, ByVal MyVer As Double, ByRef DIVS As String, ByRef NoStages As Integer, ByVal optionSetTags As Boolean, ByRef Wi As MOD_WallTemplate.WallInstance, ByRef ST As List(Of MOD_StageClass.Stage), ByRef P3 As Project3D_Deep) As Integer
 
         Dim buff As String
-        Dim nEND As Integer = CInt(e.Length - 1)
+        Dim nEND As Integer = e.Length - 1
         Dim i As Integer
         Dim ofs As Integer = nST
 
