@@ -27,7 +27,7 @@ Partial Module Reports
         Public Shared Function InsertTiltMeterGraphs(ByVal IncludeAll As Boolean, ByRef MyS As MOD_InclinoViewer.Saite) As DevExpress.XtraReports.UI.XtraReport
             Dim MyBuild As New XtraReportBuilder
             Dim b1 As New Bitmap(TemplateWidth, 870)
-            Dim g1 As Graphics = Graphics.FromImage(CType(b1, System.Drawing.Image))
+            Dim g1 As Graphics = Graphics.FromImage(b1)
 
             Dim mywidth As Integer = TemplateWidth - 100
 
@@ -36,10 +36,10 @@ Partial Module Reports
             Dim top As Integer
 
             Dim b2 As New Bitmap(TemplateWidth, 870)
-            Dim g2 As Graphics = Graphics.FromImage(CType(b2, System.Drawing.Image))
+            Dim g2 As Graphics = Graphics.FromImage(b2)
 
             Dim b3 As New Bitmap(TemplateWidth, 870)
-            Dim g3 As Graphics = Graphics.FromImage(CType(b3, System.Drawing.Image))
+            Dim g3 As Graphics = Graphics.FromImage(b3)
 
             Dim g As New correlationControl.CorrelationValuePicker()
             Dim g5 As New correlationControl.CorrelationValuePicker()
@@ -247,7 +247,7 @@ Partial Module Reports
                     Dim my0 As Image = g0.GraphControl.GetImage()
 
                     Dim b0 As New Bitmap(TemplateWidth, 800)
-                    Dim g00 As Graphics = Graphics.FromImage(CType(b0, System.Drawing.Image))
+                    Dim g00 As Graphics = Graphics.FromImage(b0)
                     g00.Clear(Color.White)
 
                     top = 0
@@ -327,7 +327,7 @@ Partial Module Reports
             ' image. Any exception returns Nothing.
             Dim MyBuild As New XtraReportBuilder
             Dim b1 As New Bitmap(TemplateWidth, 870)
-            Dim g1 As Graphics = Graphics.FromImage(CType(b1, System.Drawing.Image))
+            Dim g1 As Graphics = Graphics.FromImage(b1)
 
             Dim mywidth As Integer = TemplateWidth - 100
 
@@ -449,7 +449,7 @@ Partial Module Reports
             ' page image. Any exception returns Nothing.
             Dim MyBuild As New XtraReportBuilder
             Dim b1 As New Bitmap(TemplateWidth, 870)
-            Dim g1 As Graphics = Graphics.FromImage(CType(b1, System.Drawing.Image))
+            Dim g1 As Graphics = Graphics.FromImage(b1)
 
             Dim mywidth As Integer = TemplateWidth - 100
 
