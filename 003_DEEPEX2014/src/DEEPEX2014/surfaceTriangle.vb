@@ -137,17 +137,17 @@ Public Class surfaceTriangle
 
     Public Function withinTriangleHor(ByRef xo As Double, ByRef yo As Double) As Boolean
 
-        ' A zero z component of the normal means the triangle has no area in plan, so branco below
+        ' A zero z component of the normal means the triangle has no area in plan, so denom below
         ' would be zero.
         If n(2) = 0 Then
             Return False
         End If
 
-        Dim branco As Double = (p2.y - p3.y) * (p1.x - p3.x) + (p3.x - p2.x) * (p1.y - p3.y)
+        Dim denom As Double = (p2.y - p3.y) * (p1.x - p3.x) + (p3.x - p2.x) * (p1.y - p3.y)
 
         ' w1 and w2 are the plan-view weights of p1 and p2. The point's z is never used.
-        Dim w1 As Double = ((p2.y - p3.y) * (xo - p3.x) + (p3.x - p2.x) * (yo - p3.y)) / branco
-        Dim w2 As Double = ((p3.y - p1.y) * (xo - p3.x) + (p1.x - p3.x) * (yo - p3.y)) / branco
+        Dim w1 As Double = ((p2.y - p3.y) * (xo - p3.x) + (p3.x - p2.x) * (yo - p3.y)) / denom
+        Dim w2 As Double = ((p3.y - p1.y) * (xo - p3.x) + (p1.x - p3.x) * (yo - p3.y)) / denom
         Dim w3 As Double = 1 - w1 - w2
 
 
