@@ -316,8 +316,8 @@ Partial Module MOD_SubwayAlignment
                             End If
                             ' Only entries with a negative angle are compared here. A result of 2
                             ' drops entry i in favour of entry j.
-                            Dim valuoiu3 As Integer = ClearCloseStations(p3.SubwayOptimizer.StationOptions(filterstartfromRight(i)(0)), p3.SubwayOptimizer.StationOptions(filterstartfromRight(j)(0)), filterstartfromRight(i)(3), filterstartfromRight(j)(3), 50)
-                            Select Case valuoiu3
+                            Dim clearCode As Integer = ClearCloseStations(p3.SubwayOptimizer.StationOptions(filterstartfromRight(i)(0)), p3.SubwayOptimizer.StationOptions(filterstartfromRight(j)(0)), filterstartfromRight(i)(3), filterstartfromRight(j)(3), 50)
+                            Select Case clearCode
                                 Case 2
                                     omitcustomer = False
 
