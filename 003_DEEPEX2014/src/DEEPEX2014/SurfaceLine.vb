@@ -181,17 +181,17 @@ there:
         End Function
         Public Function ReturnMinZ() As Double
             Dim i, n As Integer
-            Dim mymaxZ As Double
+            Dim myminZ As Double
             Try
                 n = PT.GetUpperBound(0)
-                mymaxZ = PT(0).Y
+                myminZ = PT(0).Y
                 For i = 0 To n
-                    mymaxZ = Math.Min(PT(i).Y, mymaxZ)
+                    myminZ = Math.Min(PT(i).Y, myminZ)
                 Next
             Catch ex As Exception
 
             End Try
-            Return mymaxZ
+            Return myminZ
         End Function
 
         Public Sub DrawSoilPropertyTable(ByRef g As Graphics, ByRef DS As DesignSection, ByRef MyN As Integer, MyXo As Integer, MyZo As Integer, ByRef MyI As ProjectInformation, ByRef MyG As GraphSetting, ByRef MyFont As Font, ByRef MyFcolor As Color, ByRef Soils As List(Of Soil), Optional SetTransparent As Boolean = False, Optional TranLev As Integer = 100) 'soil property name c phi
