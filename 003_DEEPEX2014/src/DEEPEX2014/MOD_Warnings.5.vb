@@ -149,7 +149,7 @@ Partial Module MOD_Warnings
     Sub Warnings_GroundWaterFlow(ByRef DS As DesignSection, ByRef DS_Index As Integer, ByRef W As List(Of MOD_Warnings.Warning), ByRef STW As List(Of MOD_Warnings.Warning))
         Dim i1, nStg, i2, iType As Integer
         Dim FSval As Double
-        Dim FSmax As Double = 1000.0
+        Dim FSmin As Double = 1000.0
 
 
         Try
@@ -158,7 +158,7 @@ Partial Module MOD_Warnings
 
             For iSt = 0 To nStg
                 ' Reset per stage so one stage's minimum never carries into the next.
-                FSmax = 1000.0
+                FSmin = 1000.0
                 ' Only seepage-line stages of the first wall's staging are checked.
                 If DS.Staging(0).S(iSt).Water.Mode = SeepageType.SeepageLine Then
 
@@ -173,7 +173,7 @@ Partial Module MOD_Warnings
                                 ' Inactive cells and factors of zero or less are ignored. If none
                                 ' qualify, the 1000 sentinel is what gets compared.
                                 If DS.Staging(0).S(iSt).Pwp(i1, i2).IsActive And DS.Staging(0).S(iSt).Pwp(i1, i2).FS > 0.0 Then
-                                    FSmax = Math.Min(DS.Staging(0).S(iSt).Pwp(i1, i2).FS, FSmax)
+                                    FSmin = Math.Min(DS.Staging(0).S(iSt).Pwp(i1, i2).FS, FSmin)
                                 End If
                             Next
 
@@ -183,11 +183,11 @@ Partial Module MOD_Warnings
 
                         ' If the pore pressure grid cannot be scanned, 1.0 is used so the stage is
                         ' still compared instead of skipped.
-                        FSmax = 1.0
+                        FSmin = 1.0
                     End Try
 
                     iType = 16
-                    FSval = FSmax
+                    FSval = FSmin
                     If STW(iType).CompareToValue(STW(iType), FSval) Then
                         STW(iType).AddFromStandardWarning(W, STW(iType), DS_Index, -1, iSt, iSt, "", FSval, "")
 
