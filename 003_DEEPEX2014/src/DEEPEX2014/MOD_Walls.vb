@@ -34,7 +34,7 @@ Partial Public Module MOD_Walls
 
         Dim NST As Integer = DS.GetNumberOfStages()
         Dim MaxEL As Double = MyWall.Top
-        Dim MinEL As Double = MaxEL
+        Dim TopEL As Double = MaxEL
         Dim E As Double
         E = MyWall.Top - MyWall.L
 
@@ -49,12 +49,12 @@ Partial Public Module MOD_Walls
                     MyWall.L += P3.RT_WallSections(MyWall.MyRT_WallIndex).Yk
                 End If
                 If MyWall.WallIsInclined Then
-                    MinEL = Mod_Math.Array_FindMax(DS.Staging(Windex).RT_Wal.y)
+                    TopEL = Mod_Math.Array_FindMax(DS.Staging(Windex).RT_Wal.y)
                     E = Mod_Math.Array_FindMin(DS.Staging(Windex).RT_Wal.y)
                 End If
 
             Else
-                MinEL = Mod_Math.Array_FindMax(DS.Staging(Windex).RT_Wal.y)
+                TopEL = Mod_Math.Array_FindMax(DS.Staging(Windex).RT_Wal.y)
                 If Not P3.RT_WallSections(MyWall.MyRT_WallIndex).UserHasKey Then
                     E = Mod_Math.Array_FindMin(DS.Staging(Windex).RT_Wal.y)
                 Else
@@ -63,7 +63,7 @@ Partial Public Module MOD_Walls
                     E = DS.Staging(Windex).RT_Wal.y(0)
                 End If
                 ' The wall length is reset to the vertical span of the RT wall points.
-                MyWall.L = MinEL - E
+                MyWall.L = TopEL - E
             End If
 
         Else
@@ -80,22 +80,22 @@ Partial Public Module MOD_Walls
             Try
                 If Not DS.WallElements Is Nothing Then
                     ier = DS.WallElements.Count - 1
-                    MinEL = DS.WallElements(0).WallElementsTopEL(MyWall, DS.WallElements, Windex)
+                    TopEL = DS.WallElements(0).WallElementsTopEL(MyWall, DS.WallElements, Windex)
                     ' The top node is never placed below the wall top.
-                    MinEL = Math.Max(MaxEL, MinEL)
+                    TopEL = Math.Max(MaxEL, TopEL)
                     ElementsExist = True
                     E = DS.WallElements(0).WallElementsBotEL(MyWall, DS.WallElements, Windex)
                 Else
-                    MinEL = MaxEL
+                    TopEL = MaxEL
                     ElementsExist = False
                 End If
             Catch ex As Exception
-                MinEL = MaxEL
+                TopEL = MaxEL
                 ElementsExist = False
             End Try
         End If
 
-        tempELA = MinEL
+        tempELA = TopEL
         tempELB = E
 
         'First we set the element size
