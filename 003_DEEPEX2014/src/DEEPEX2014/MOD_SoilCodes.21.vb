@@ -273,9 +273,8 @@ Partial Module MOD_SoilCodes
         ' The flag is set before SetAASHTOcaseFactors is called on this same case.
         S1.S(c).UseExtendedAASHTOdefinitions = True
 
-        ' This call runs whatever UseExtendedDef is, so case 1 always carries AASHTO factors. The
-        ' 75 is passed as given.
-        SetAASHTOcaseFactors(S1.S(c), 75, False)
+        ' This call runs whatever UseExtendedDef is, so case 1 always carries AASHTO factors.
+        SetAASHTOcaseFactors(S1.S(c), USACE_EM_1110_2_2014_R1, False)
         c = 2
         S1.S(c).Name = "R2A (normal+surch.)"
         S1.S(c).Description = "Normal operating plus surcharge"
