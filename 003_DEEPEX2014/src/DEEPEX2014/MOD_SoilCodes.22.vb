@@ -401,7 +401,7 @@ Partial Module MOD_SoilCodes
         ' This call comes after every other field of the case has been set, so any value it writes
         ' replaces the one assigned above. Moving it earlier would let the plain assignments win
         ' instead.
-        SetAASHTOcaseFactors(S1.S(iCase), 75, False)
+        SetAASHTOcaseFactors(S1.S(iCase), USACE_EM_1110_2_2014_C1B, False)
 
         '''''''''''''''''''''''''''''''''''''''''
         iCase = 3
