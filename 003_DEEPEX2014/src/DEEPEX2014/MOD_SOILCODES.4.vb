@@ -515,7 +515,7 @@ Partial Module MOD_SoilCodes
         If UseExtendedDef Then
 
             S1.S(CaseID).UseExtendedAASHTOdefinitions = True
-            SetAASHTOcaseFactors(S1.S(CaseID), 2, False)
+            SetAASHTOcaseFactors(S1.S(CaseID), AASHTO_2010_StrengthII, False)
             S1.S(CaseID).FS_WL.SetValues(0, 0)
             S1.S(CaseID).FS_WS.SetValues(0.0#, 0.0#)
             ' FS_WA is set only in Strength II and Strength IV, both times to (1, 1).
@@ -640,7 +640,7 @@ Partial Module MOD_SoilCodes
         If UseExtendedDef Then
 
             S1.S(CaseID).UseExtendedAASHTOdefinitions = True
-            SetAASHTOcaseFactors(S1.S(CaseID), 3, False)
+            SetAASHTOcaseFactors(S1.S(CaseID), AASHTO_2010_StrengthIII, False)
             S1.S(CaseID).FS_WL.SetValues(0, 0)
             ' Of the extended cases, only Strength III and Strength V give FS_WS a non-zero first
             ' value. Only Strength V also gives FS_WL one.

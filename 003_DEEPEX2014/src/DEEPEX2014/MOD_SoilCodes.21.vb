@@ -493,7 +493,7 @@ Partial Module MOD_SoilCodes
         If UseExtendedDef Then
 
             S1.S(c).UseExtendedAASHTOdefinitions = True
-            SetAASHTOcaseFactors(S1.S(c), 2, False)
+            SetAASHTOcaseFactors(S1.S(c), AASHTO_2010_StrengthII, False)
 
             ' These calls follow SetAASHTOcaseFactors, so the FS_WL, FS_WS and FS_WA values set
             ' here override anything that call wrote to them.
@@ -616,7 +616,7 @@ Partial Module MOD_SoilCodes
 
         If UseExtendedDef Then
             S1.S(c).UseExtendedAASHTOdefinitions = True
-            SetAASHTOcaseFactors(S1.S(c), 3, False)
+            SetAASHTOcaseFactors(S1.S(c), AASHTO_2010_StrengthIII, False)
             S1.S(c).FS_WL.SetValues(0.0, 0.0)
             ' Unlike case 3, the first FS_WS value is 1.0 here and FS_WA is not set at all, so it
             ' keeps whatever the earlier steps left.

@@ -458,7 +458,7 @@ Partial Module MOD_SoilCodes
 
         If UseExtendedDef = True Then
             S1.S(C).UseExtendedAASHTOdefinitions = True
-            Call SetAASHTOcaseFactors(S1.S(C), 2, False)
+            Call SetAASHTOcaseFactors(S1.S(C), AASHTO_2010_StrengthII, False)
         End If
 
         'EXTREME I  Load combination including earthquake

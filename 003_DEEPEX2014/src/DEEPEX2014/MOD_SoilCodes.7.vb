@@ -539,7 +539,7 @@ Partial Module MOD_SoilCodes
 
 
             S1.S(a).UseExtendedAASHTOdefinitions = True
-            SetAASHTOcaseFactors(S1.S(a), 2, False)
+            SetAASHTOcaseFactors(S1.S(a), AASHTO_2010_StrengthII, False)
 
 
             S1.S(a).FS_WL.SetValues(0.0, 0.0)
@@ -669,7 +669,7 @@ Partial Module MOD_SoilCodes
 
 
             S1.S(a).UseExtendedAASHTOdefinitions = True
-            SetAASHTOcaseFactors(S1.S(a), 3, False)
+            SetAASHTOcaseFactors(S1.S(a), AASHTO_2010_StrengthIII, False)
 
 
             S1.S(a).FS_WA.SetValues(1.0, 0.0)

@@ -556,7 +556,7 @@ Partial Module MOD_SoilCodes
         If UseExtendedDef = True Then
             S1.S(c).UseExtendedAASHTOdefinitions = True
             ' Strength II takes factor set 2 and, unlike Ia and Ib, turns WS on.
-            SetAASHTOcaseFactors(S1.S(c), 2, False)
+            SetAASHTOcaseFactors(S1.S(c), AASHTO_2010_StrengthII, False)
 
             S1.S(c).FS_WA.SetValues(1, 0)
             S1.S(c).FS_WL.SetValues(0, 0)
@@ -698,7 +698,7 @@ Partial Module MOD_SoilCodes
             S1.S(c).UseExtendedAASHTOdefinitions = True
             ' At index 4 this case takes factor set 3, so the set number here is one below the
             ' case index.
-            SetAASHTOcaseFactors(S1.S(c), 3, False)
+            SetAASHTOcaseFactors(S1.S(c), AASHTO_2010_StrengthIII, False)
 
             S1.S(c).FS_WA.SetValues(1, 0)
             S1.S(c).FS_WS.SetValues(1, 0)

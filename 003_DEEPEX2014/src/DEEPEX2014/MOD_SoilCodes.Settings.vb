@@ -412,7 +412,7 @@ Partial Module MOD_SoilCodes
         S1.S(I).Name = "Strength II"
         ' Called before the description and factors, so the assignments below take precedence over
         ' anything it sets for the same fields.
-        SetAASHTOcaseFactors(S1.S(I), 2, False)
+        SetAASHTOcaseFactors(S1.S(I), AASHTO_2010_StrengthII, False)
 
         S1.S(I).Description = "Load combination relating to the use of bridge by Owner-specified special design vehicles"
 
