@@ -272,7 +272,7 @@ Partial Module MOD_SoilCodes
             ' The second argument is not CaseID. Strength Ia and Strength Ib both pass 1. From
             ' Strength II on it is CaseID minus one: 2 for case 3, up to 7 for case 8. Keep this
             ' mapping if cases are inserted or reordered.
-            SetAASHTOcaseFactors(S1.S(CaseID), 1, False)
+            SetAASHTOcaseFactors(S1.S(CaseID), AASHTO_2010_StrengthI, False)
             ' These calls come after SetAASHTOcaseFactors, so the separate live-load and wind
             ' pairs given here are the ones left on the case, whatever that call writes to them.
             ' Both pairs are zero in Strength Ia and Strength Ib.
@@ -395,7 +395,7 @@ Partial Module MOD_SoilCodes
         If UseExtendedDef Then
 
             S1.S(CaseID).UseExtendedAASHTOdefinitions = True
-            SetAASHTOcaseFactors(S1.S(CaseID), 1, False)
+            SetAASHTOcaseFactors(S1.S(CaseID), AASHTO_2010_StrengthI, False)
             S1.S(CaseID).FS_WL.SetValues(0, 0)
             S1.S(CaseID).FS_WS.SetValues(0.0#, 0.0#)
 
@@ -757,7 +757,7 @@ Partial Module MOD_SoilCodes
         If UseExtendedDef Then
 
             S1.S(CaseID).UseExtendedAASHTOdefinitions = True
-            SetAASHTOcaseFactors(S1.S(CaseID), 4, False)
+            SetAASHTOcaseFactors(S1.S(CaseID), AASHTO_2010_StrengthIV, False)
             S1.S(CaseID).FS_WL.SetValues(0, 0)
             S1.S(CaseID).FS_WS.SetValues(0.0#, 0.0#)
             S1.S(CaseID).FS_WA.SetValues(1, 1)
@@ -871,7 +871,7 @@ Partial Module MOD_SoilCodes
         If UseExtendedDef Then
 
             S1.S(CaseID).UseExtendedAASHTOdefinitions = True
-            SetAASHTOcaseFactors(S1.S(CaseID), 5, False)
+            SetAASHTOcaseFactors(S1.S(CaseID), AASHTO_2010_StrengthV, False)
             S1.S(CaseID).FS_WL.SetValues(1, 0)
             S1.S(CaseID).FS_WS.SetValues(1.0#, 0.0#)
 
@@ -995,7 +995,7 @@ Partial Module MOD_SoilCodes
         If UseExtendedDef Then
 
             S1.S(CaseID).UseExtendedAASHTOdefinitions = True
-            SetAASHTOcaseFactors(S1.S(CaseID), 6, False)
+            SetAASHTOcaseFactors(S1.S(CaseID), AASHTO_2010_ExtremeEventI, False)
             S1.S(CaseID).FS_WL.SetValues(0, 0)
             S1.S(CaseID).FS_WS.SetValues(0, 0)
         End If
@@ -1111,7 +1111,7 @@ Partial Module MOD_SoilCodes
             If UseExtendedDef Then
 
                 S1.S(CaseID).UseExtendedAASHTOdefinitions = True
-                SetAASHTOcaseFactors(S1.S(CaseID), 7, False)
+                SetAASHTOcaseFactors(S1.S(CaseID), AASHTO_2010_ExtremeEventII, False)
 
                 S1.S(CaseID).FS_WL.SetValues(0, 0)
                 S1.S(CaseID).FS_WS.SetValues(0, 0)

@@ -252,7 +252,7 @@ Partial Module MOD_SoilCodes
             ' This call comes after every assignment for the case, so any factor it writes
             ' replaces the value set above. Its second argument does not follow C: indices 1 and 2
             ' both pass 1, index 3 passes 2, index 4 passes 6 and index 5 passes 7.
-            Call SetAASHTOcaseFactors(S1.S(C), 1, False)
+            Call SetAASHTOcaseFactors(S1.S(C), AASHTO_2010_StrengthI, False)
         End If
 
         'STRENGTH I2 - ALTERNATIVE FAVORABLE PERMANENT LOAD
@@ -353,7 +353,7 @@ Partial Module MOD_SoilCodes
 
         If UseExtendedDef = True Then
             S1.S(C).UseExtendedAASHTOdefinitions = True
-            Call SetAASHTOcaseFactors(S1.S(C), 1, False)
+            Call SetAASHTOcaseFactors(S1.S(C), AASHTO_2010_StrengthI, False)
         End If
 
         'STRENGTH II
@@ -560,7 +560,7 @@ Partial Module MOD_SoilCodes
 
         If UseExtendedDef = True Then
             S1.S(C).UseExtendedAASHTOdefinitions = True
-            Call SetAASHTOcaseFactors(S1.S(C), 6, False)
+            Call SetAASHTOcaseFactors(S1.S(C), AASHTO_2010_ExtremeEventI, False)
         End If
 
         'EXTREME II  Load combination (other than seismic) including ice load, vehicle and vessel collision
@@ -664,7 +664,7 @@ Partial Module MOD_SoilCodes
 
             If UseExtendedDef = True Then
                 S1.S(C).UseExtendedAASHTOdefinitions = True
-                Call SetAASHTOcaseFactors(S1.S(C), 7, False)
+                Call SetAASHTOcaseFactors(S1.S(C), AASHTO_2010_ExtremeEventII, False)
             End If
         End If
 

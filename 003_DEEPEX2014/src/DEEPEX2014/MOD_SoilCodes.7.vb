@@ -284,7 +284,7 @@ Partial Module MOD_SoilCodes
 
 
             S1.S(a).UseExtendedAASHTOdefinitions = True
-            SetAASHTOcaseFactors(S1.S(a), 1, False)
+            SetAASHTOcaseFactors(S1.S(a), AASHTO_2010_StrengthI, False)
 
 
             ' These SetValues calls come after SetAASHTOcaseFactors, so for any field that call
@@ -410,7 +410,7 @@ Partial Module MOD_SoilCodes
 
 
             S1.S(a).UseExtendedAASHTOdefinitions = True
-            SetAASHTOcaseFactors(S1.S(a), 1, False)
+            SetAASHTOcaseFactors(S1.S(a), AASHTO_2010_StrengthI, False)
 
 
             S1.S(a).FS_WL.SetValues(0.0, 0.0)
@@ -799,7 +799,7 @@ Partial Module MOD_SoilCodes
 
 
             S1.S(a).UseExtendedAASHTOdefinitions = True
-            SetAASHTOcaseFactors(S1.S(a), 4, False)
+            SetAASHTOcaseFactors(S1.S(a), AASHTO_2010_StrengthIV, False)
             S1.S(a).FS_WA.SetValues(1.0, 0.0)
             S1.S(a).FS_WS.SetValues(0.0, 0.0)
             S1.S(a).FS_WL.SetValues(0.0, 0.0)
@@ -927,7 +927,7 @@ Partial Module MOD_SoilCodes
 
 
             S1.S(a).UseExtendedAASHTOdefinitions = True
-            SetAASHTOcaseFactors(S1.S(a), 5, False)
+            SetAASHTOcaseFactors(S1.S(a), AASHTO_2010_StrengthV, False)
             S1.S(a).FS_WA.SetValues(1.0, 0.0)
             S1.S(a).FS_WS.SetValues(1.0, 0.0)
             S1.S(a).FS_WL.SetValues(1.0, 0.0)
@@ -1051,7 +1051,7 @@ Partial Module MOD_SoilCodes
 
 
             S1.S(a).UseExtendedAASHTOdefinitions = True
-            SetAASHTOcaseFactors(S1.S(a), 6, False)
+            SetAASHTOcaseFactors(S1.S(a), AASHTO_2010_ExtremeEventI, False)
             S1.S(a).FS_WA.SetValues(1.0, 0.0)
             S1.S(a).FS_WS.SetValues(0.0, 0.0)
             S1.S(a).FS_WL.SetValues(0.0, 0.0)
@@ -1178,7 +1178,7 @@ Partial Module MOD_SoilCodes
 
 
                 S1.S(a).UseExtendedAASHTOdefinitions = True
-                SetAASHTOcaseFactors(S1.S(a), 7, False)
+                SetAASHTOcaseFactors(S1.S(a), AASHTO_2010_ExtremeEventII, False)
 
 
                 S1.S(a).FS_WA.SetValues(1.0, 0.0)

@@ -291,7 +291,7 @@ Partial Module MOD_SoilCodes
             S1.S(c).UseExtendedAASHTOdefinitions = True
             ' The second argument picks a factor set and is not the case index. Strength Ia and Ib
             ' both use set 1, Strength II uses 2, Strength III uses 3, and Strength V uses 5.
-            SetAASHTOcaseFactors(S1.S(c), 1, False)
+            SetAASHTOcaseFactors(S1.S(c), AASHTO_2010_StrengthI, False)
 
             S1.S(c).FS_WA.SetValues(1, 0)
             S1.S(c).FS_WL.SetValues(0, 0)
@@ -422,7 +422,7 @@ Partial Module MOD_SoilCodes
 
         If UseExtendedDef = True Then
             S1.S(c).UseExtendedAASHTOdefinitions = True
-            SetAASHTOcaseFactors(S1.S(c), 1, False)
+            SetAASHTOcaseFactors(S1.S(c), AASHTO_2010_StrengthI, False)
 
             S1.S(c).FS_WA.SetValues(1, 0)
             S1.S(c).FS_WL.SetValues(0, 0)
@@ -834,7 +834,7 @@ Partial Module MOD_SoilCodes
         If UseExtendedDef Then
             S1.S(c).UseExtendedAASHTOdefinitions = True
             ' This is the only case that sets WL to 1. All the others keep it at 0.
-            SetAASHTOcaseFactors(S1.S(c), 5, False)
+            SetAASHTOcaseFactors(S1.S(c), AASHTO_2010_StrengthV, False)
 
             S1.S(c).FS_WA.SetValues(1, 0)
             S1.S(c).FS_WS.SetValues(1, 0)

@@ -43,7 +43,7 @@ Partial Module MOD_SoilCodes
         S1.S(I).Description = "Normal operational use with winds up to 55 mph. Combination to be used with slope stability. For soil nailed walls, suggested FS obtained from Table 5.3, FHWA0-IF-03-017"
         ' This call comes before the explicit assignments. Any field set both there and below
         ' keeps the value written below, so moving the call later would let it overwrite them.
-        SetAASHTOcaseFactors(S1.S(I), 8, False)
+        SetAASHTOcaseFactors(S1.S(I), AASHTO_2010_ServiceI, False)
 
         'General Factors
         S1.S(I).F_C = 1.0 'Multiplier for SpecificSoil Strength C (Cohesion)
@@ -169,7 +169,7 @@ Partial Module MOD_SoilCodes
         S1.S(I).Description = "Basic load combination relating to normal use without wind (with min factors for permanent favorable loads). Combination is not applicable to slope stability analysis."
         ' Strength Ia and Ib pass the same case index, 1. Their factors differ only in the
         ' surcharge: Ia uses F_LP 1.00 and F_LPfavor 0.9, Ib uses 1.35 and 1.0.
-        SetAASHTOcaseFactors(S1.S(I), 1, False)
+        SetAASHTOcaseFactors(S1.S(I), AASHTO_2010_StrengthI, False)
 
         'General Factors
         S1.S(I).F_C = 1.0 'Multiplier for SpecificSoil Strength C (Cohesion)
@@ -289,7 +289,7 @@ Partial Module MOD_SoilCodes
 
         S1.S(I).Name = "Strength Ib"
         S1.S(I).Description = "Basic load combination relating to normal use without wind (with max factors for permanent favorable loads). Combination is not applicable to slope stability analysis."
-        SetAASHTOcaseFactors(S1.S(I), 1, False)
+        SetAASHTOcaseFactors(S1.S(I), AASHTO_2010_StrengthI, False)
 
         'General Factors
         S1.S(I).F_C = 1.0 'Multiplier for SpecificSoil Strength C (Cohesion)
@@ -541,7 +541,7 @@ Partial Module MOD_SoilCodes
         I = 4 'Maximum lateral loading (AASHTO LRFD, 2012)
         S1.S(I).Name = "Extreme I"
         S1.S(I).Description = "EQK: Load combination including earthquake, load factor gammaEQ might have to be determined for each project."
-        SetAASHTOcaseFactors(S1.S(I), 6, False)
+        SetAASHTOcaseFactors(S1.S(I), AASHTO_2010_ExtremeEventI, False)
 
         'General Factors
         S1.S(I).F_C = 1.0 'Multiplier for SpecificSoil Strength C (Cohesion)
