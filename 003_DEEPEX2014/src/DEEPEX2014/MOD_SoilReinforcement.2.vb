@@ -1598,10 +1598,10 @@ L0:
         Function ReturnTlossFromPercentage(ByRef S As SoilReinforcement, ByRef PercentageLoss1 As Double) As Double
             Dim r0, r, A0, A1, Ploss As Double
             Ploss = PercentageLoss1
-            r0 = CDbl(Math.Sqrt(4.0# * A0 / PI))
+            r0 = Math.Sqrt(4.0# * A0 / PI)
             A1 = A0 * (1.0# - Ploss / 100)
             A1 = Math.Max(A1, 0.0#)
-            r = CDbl(Math.Sqrt(4.0# * A1 / PI))
+            r = Math.Sqrt(4.0# * A1 / PI)
             Return (0.5 * (r0 - r))
         End Function
         Function CalculatePercentageLoss(ByRef S As SoilReinforcement, ByRef tLoss As Double) As Double
