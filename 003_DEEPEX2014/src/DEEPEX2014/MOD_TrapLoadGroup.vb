@@ -702,8 +702,7 @@ Public Module MOD_TrapLoadGroup
                     myC = maxC
                 End If
             End If
-            Dim MYOUT As Double = MyF * myC
-            Return MYOUT
+            Return MyF * myC
         End Function
         Sub DrawtrapLoad(ByRef g As Graphics, ByVal MyStage As Integer, ByVal Xo As Integer, ByVal Yo As Integer,
                        ByRef MyG As GraphSetting, MyI As ProjectInformation,
@@ -1770,8 +1769,7 @@ Public Module MOD_TrapLoadGroup
                     myC = maxc
                 End If
             End If
-            Dim MYOUT As Double = MyF * myC
-            Return MYOUT
+            Return MyF * myC
         End Function
         Sub DrawLoad(ByRef g As Graphics, ByVal MyStage As Integer, ByVal Xo As Integer, ByVal Yo As Integer,
                      ByRef MyG As GraphSetting, MyI As ProjectInformation,
