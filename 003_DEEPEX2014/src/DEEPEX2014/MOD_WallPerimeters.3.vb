@@ -402,8 +402,7 @@ Partial Module MOD_WallPerimeters
             Dim ser = GetSegmentDx(P3)
 
             If Not ser Is Nothing Then
-                Dim str = Utilities.XML.ExportToSingleLineXmlString(ser)
-                Return str
+                Return Utilities.XML.ExportToSingleLineXmlString(ser)
             End If
 
             Return Nothing
@@ -463,8 +462,7 @@ Partial Module MOD_WallPerimeters
 
                 Dim lst As List(Of WallItemDx) = ser.GetItemList()
 
-                Dim str = Utilities.XML.ExportToSingleLineXmlString(lst)
-                Return str
+                Return Utilities.XML.ExportToSingleLineXmlString(lst)
             End If
 
             Return Nothing
