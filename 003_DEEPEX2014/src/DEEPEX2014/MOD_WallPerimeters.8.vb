@@ -22,8 +22,7 @@ Partial Module MOD_WallPerimeters
                 Dim wmax As Double = mywall.Beam.D
                 ' The wall W is converted with ConvLD before ReturnInterfaceR receives it.
                 Dim wui As Double = mywall.W * MyI.ConvLD
-                Dim uiv As Double = WallTypeClasses(mywall.WallTypeClassIndex).ReturnInterfaceR(wui, wmax, MyI.RoundDX)
-                Return uiv
+                Return WallTypeClasses(mywall.WallTypeClassIndex).ReturnInterfaceR(wui, wmax, MyI.RoundDX)
 
             End If
 
@@ -40,8 +39,7 @@ Partial Module MOD_WallPerimeters
                 Dim wmax As Double = mywall.Beam.D
 
                 Dim wui As Double = mywall.W * MyI.ConvLD
-                Dim uiv As Double = WallTypeClasses(mywall.WallTypeClassIndex).ReturnInterfaceR(wui, wmax, MyI.RoundDX)
-                Return uiv
+                Return WallTypeClasses(mywall.WallTypeClassIndex).ReturnInterfaceR(wui, wmax, MyI.RoundDX)
 
             End If
 
