@@ -413,8 +413,7 @@ Public Module MOD_TunnelGasket
             ' The two curve values at x are blended by where Offset falls between the two offsets.
             ' For the default water-tightness curves at x = 2 and Offset 7.5, y0 is 38 and y1 is
             ' 31.
-            Dim out As Double = Find_VALinBetweenX(Offset, L(IDmin).OffsetMM, y0, L(IDMax).OffsetMM, y1)
-            Return out
+            Return Find_VALinBetweenX(Offset, L(IDmin).OffsetMM, y0, L(IDMax).OffsetMM, y1)
         End Function
         Public Shared Function FindXvalueAtY(ByRef L As List(Of TunnelGasketGapDiagram), ByRef y As Double, ByRef Offset As Double) As Double
             Dim IDmin, IDMax As Integer
@@ -432,8 +431,7 @@ Public Module MOD_TunnelGasket
             console1 = L(IDmin).PT(L(IDmin).PT.Count - 1).X + 2.0
             If Not Path_Segment_Intersect(L(IDmin).PT, -1, y, console1, y, x0, y0) Then Return -1
             If Not Path_Segment_Intersect(L(IDMax).PT, -1, y, console1, y, x1, y1) Then Return -1
-            Dim out1 As Double = Find_VALinBetweenX(Offset, L(IDmin).OffsetMM, x0, L(IDMax).OffsetMM, x1)
-            Return out1
+            Return Find_VALinBetweenX(Offset, L(IDmin).OffsetMM, x0, L(IDMax).OffsetMM, x1)
         End Function
         Public Sub ModifyUnits(ByRef convX As Double, ByRef ConvY As Double)
             Me.OffsetMM *= convX
