@@ -340,19 +340,19 @@ L0:
     Sub LineLoad_ApplyToWallWithTriangularDistribution(ByRef L As LineLoad, ByRef MyW As WallResults, ByRef ST As Stage, ByRef DS As DesignSection, ByRef MyN As Integer, THETAdegV As Double, ByRef MyLF As Double,
                                                   ByRef OptConsiderSoilPHI As Double, ByRef tempUserCode As General_SoilCode, ByRef MyWi As WallInstance, ByRef P3 As Project3D_Deep)
 
-        ' Despite its name, THETAdeg holds radians from here on. The soil friction angle replaces
+        ' THETArad is in radians. The soil friction angle replaces
         ' it when the option is set.
-        Dim THETAdeg As Double = (90 - DS.Staging(0).S(0).STRIP_BETA) * Math.PI / 180
+        Dim THETArad As Double = (90 - DS.Staging(0).S(0).STRIP_BETA) * Math.PI / 180
         Dim XXlimR As Double = 1
         If OptConsiderSoilPHI <> 0 Then
             Dim tS As Soil = SoilAt_XYZ(MyN, L.X, L.Z(MyN) - 0.01, DS, P3.Borings(DS.BoringIndex), P3.Soils, tempUserCode, True, DS.UseCustomLineMode, False, False, P3.Slabs, P3, 0)
-            THETAdeg = tS.FR
+            THETArad = tS.FR
         End If
-        Dim TANTHETA As Double = -Math.Tan(THETAdeg)
+        Dim TANTHETA As Double = -Math.Tan(THETArad)
         ' ELlimTriR follows the angle theta, and ELlimTri follows 45 degrees + theta/2, which is
         ' steeper below 90 degrees. For example, theta = 30 degrees at distance 2 gives depths of
         ' 1.155 and 3.464, so H = 2.309.
-        Dim ELlimTri As Double = -Math.Tan(Math.PI / 4 + THETAdeg / 2)
+        Dim ELlimTri As Double = -Math.Tan(Math.PI / 4 + THETArad / 2)
         Dim ELlimTriR As Double, H As Double = 0, ELBott As Double
 
         If L.X < MyW.RES.x Then
