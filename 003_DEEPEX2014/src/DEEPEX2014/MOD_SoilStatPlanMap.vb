@@ -199,11 +199,11 @@ Module MOD_SoilStatPlanMap
             Dim UIT As String = MOD_SoilStatPoint.SoilStatPoint.ReturnItemTypeUnits(Project3D.GeneralInfo, ItemType)
             Dim TXT As String = MOD_SoilStatPoint.SoilStatPoint.ReturnItemType(ItemType) & "(" & UIT & ")"
             Dim SD As Integer = 2
-            Dim hhh As Integer = g.MeasureString(TXT, MyFontMedium).Height
+            Dim textHeight As Integer = g.MeasureString(TXT, MyFontMedium).Height
             TXT = "From EL: " & Math.Round(ELTOP, 3) & " to " & Math.Round(ELBOT, 3) & vbCrLf & TXT
             ' The two-line header sits 2.5 text heights above Yo so it clears the first tick
             ' label.
-            g.DrawString(TXT, MyFontMedium, Brushes.Black, Xo, Yo - hhh * 2.5)
+            g.DrawString(TXT, MyFontMedium, Brushes.Black, Xo, Yo - textHeight * 2.5)
 
             y1 = Yo
             x1 = Xo
@@ -211,7 +211,7 @@ Module MOD_SoilStatPlanMap
             x3 = x2 + 5
             g.DrawLine(Pens.Black, x2, y1, x3, y1)
             Dim TX As Integer = x3 + 3
-            Dim TY As Integer = y1 - hhh / 2
+            Dim TY As Integer = y1 - textHeight / 2
             g.DrawString(Math.Round(MinVal, SD), MyFontMedium, Brushes.Black, TX, TY)
 
             For V = MinVal + DIV To MaxVal Step DIV
@@ -233,8 +233,8 @@ Module MOD_SoilStatPlanMap
                 g.DrawLine(Pens.Black, x2, y2, x3, y2)
                 ' A label is drawn only when it clears the previous one by a full text height.
                 ' Otherwise only the tick is drawn.
-                If y2 > TY + hhh Then
-                    TY = y2 - hhh / 2
+                If y2 > TY + textHeight Then
+                    TY = y2 - textHeight / 2
                     g.DrawString(Math.Round(V, SD), MyFontMedium, Brushes.Black, TX, TY)
                 End If
 
