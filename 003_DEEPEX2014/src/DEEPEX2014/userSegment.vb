@@ -271,7 +271,7 @@ Public Class userSegment
 
             Dim xc As Double
             Dim yc As Double
-            Dim yosqrt As Double
+            Dim discriminant As Double
             Dim mc As Double
             Dim Rarc As Double
             If Not Me.y = yo Then
@@ -341,12 +341,12 @@ Public Class userSegment
                     If xc < (Me.x + xo) / 2 Then
                         ' This quadratic comes from putting y = mc*x + bc into the circle
                         ' equation. The root sign picks the side away from the centre.
-                        yosqrt = ((2 * mc * bc) - (2 * mc * yc) - (2 * xc)) ^ 2 - 4 * ((mc) ^ 2 + 1) * (bc ^ 2 + -2 * bc * yc + yc ^ 2 + xc ^ 2 - Rarc ^ 2)
-                        xmax = (-((2 * mc * bc) - (2 * mc * yc) - (2 * xc)) + Math.Sqrt(yosqrt)) / (2 * ((mc) ^ 2 + 1))
+                        discriminant = ((2 * mc * bc) - (2 * mc * yc) - (2 * xc)) ^ 2 - 4 * ((mc) ^ 2 + 1) * (bc ^ 2 + -2 * bc * yc + yc ^ 2 + xc ^ 2 - Rarc ^ 2)
+                        xmax = (-((2 * mc * bc) - (2 * mc * yc) - (2 * xc)) + Math.Sqrt(discriminant)) / (2 * ((mc) ^ 2 + 1))
                         ymax = mc * xmax + bc
                     ElseIf xc >= (Me.x + xo) / 2 Then
-                        yosqrt = ((2 * mc * bc) - (2 * mc * yc) - (2 * xc)) ^ 2 - 4 * ((mc) ^ 2 + 1) * (bc ^ 2 + -2 * bc * yc + yc ^ 2 + xc ^ 2 - Rarc ^ 2)
-                        xmax = (-((2 * mc * bc) - (2 * mc * yc) - (2 * xc)) - Math.Sqrt(yosqrt)) / (2 * ((mc) ^ 2 + 1))
+                        discriminant = ((2 * mc * bc) - (2 * mc * yc) - (2 * xc)) ^ 2 - 4 * ((mc) ^ 2 + 1) * (bc ^ 2 + -2 * bc * yc + yc ^ 2 + xc ^ 2 - Rarc ^ 2)
+                        xmax = (-((2 * mc * bc) - (2 * mc * yc) - (2 * xc)) - Math.Sqrt(discriminant)) / (2 * ((mc) ^ 2 + 1))
                         ymax = mc * xmax + bc
                     End If
                 End If
