@@ -1151,8 +1151,8 @@ Public Module MOD_WallTemplate
       Dim MCapRightGlobal As Double
       Dim MRATIO_R1_Global As Double
       Dim MRATIO_L1_Global As Double
-      Dim iiii As Integer
-      Dim jjjj As Integer
+      Dim iiLeft As Integer
+      Dim jjLeft As Integer
       Dim iiRL As Integer
       Dim jjRL As Integer
 
@@ -1183,8 +1183,8 @@ Public Module MOD_WallTemplate
           If MsrLeft > MRATIO_L1_Global Then
             MCapLeftGlobal = MresLeft
             MRATIO_L1_Global = MsrLeft
-            iiii = ia
-            jjjj = st
+            iiLeft = ia
+            jjLeft = st
 
           End If
 
@@ -1247,8 +1247,8 @@ Public Module MOD_WallTemplate
       ' A tie between the sides reports the right-side node and stage.
       STRmaxM = Math.Max(Math.Abs(MRATIO_R1_Global), Math.Abs(MRATIO_L1_Global))
       If Math.Abs(MRATIO_R1_Global) < Math.Abs(MRATIO_L1_Global) Then
-        iST_STRmaxM = jjjj
-        i_STRmaxM = iiii
+        iST_STRmaxM = jjLeft
+        i_STRmaxM = iiLeft
       Else
         iST_STRmaxM = jjRL
         i_STRmaxM = iiRL
