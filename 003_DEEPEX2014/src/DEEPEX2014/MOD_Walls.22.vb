@@ -528,18 +528,18 @@ Partial Module MOD_Walls
 
 
                     Case clsPileType.BOX_SHEET
-                        Dim ppp As Integer
-                        ' Indices other than 31 and 32 keep ppp at 0. The spacings are reset only
+                        Dim boxType As Integer
+                        ' Indices other than 31 and 32 keep boxType at 0. The spacings are reset only
                         ' when the database read succeeds.
                         Select Case Me.WallTypeClassIndex
                             Case 31
-                                ppp = 0
+                                boxType = 0
                             Case 32
-                                ppp = 1
+                                boxType = 1
                         End Select
 
                         Dim MBX As New BoxSheetPile
-                        Dim success As Boolean = MBX.ReadFromDatabase("AZ31", MyI, ppp)
+                        Dim success As Boolean = MBX.ReadFromDatabase("AZ31", MyI, boxType)
                         If success = True Then
                             MBX.Copy(MyBoxSheet)
                             Me.S = 1
