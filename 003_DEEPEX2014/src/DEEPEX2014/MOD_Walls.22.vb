@@ -533,9 +533,9 @@ Partial Module MOD_Walls
                         ' when the database read succeeds.
                         Select Case Me.WallTypeClassIndex
                             Case 31
-                                boxType = 0
+                                boxType = BoxSheetPile.TYPE_BOX_Z
                             Case 32
-                                boxType = 1
+                                boxType = BoxSheetPile.TYPE_DOUBLE_BOX_U
                         End Select
 
                         Dim MBX As New BoxSheetPile
