@@ -352,8 +352,8 @@ Partial Public Class SoilData
                 ' The convertor is built from UnitConvert(1) to the entry for the current unit
                 ' system, which UnitSystem - 1 indexes. The new soil's metric defaults are then
                 ' passed through ModifyUnits_Soil.
-                Dim aaa = DetermineUnitConvertor(UnitConvert(1), UnitConvert(Project3D.GeneralInfo.UnitSystem - 1))
-                ModifyUnits_Soil(MySoils(n), aaa, True)
+                Dim convertor = DetermineUnitConvertor(UnitConvert(1), UnitConvert(Project3D.GeneralInfo.UnitSystem - 1))
+                ModifyUnits_Soil(MySoils(n), convertor, True)
             End If
         End If
         ' These defaults are set after the unit branches, so every unit system gets the same
