@@ -1729,8 +1729,8 @@ L0:
                     If Project3D.GeneralInfo.UnitSystem > 1 Then zt = 0.3048 * zt
                     Dim del_z As Double = ztop - z1
                     If del_z < zt Then
-                        Fstarz0 = CDbl(Math.Min(1.2 + Math.Log10(Cu), 2.0#))
-                        Fstarz0 = CDbl(Math.Min(Fstarz0, 2.0#))
+                        Fstarz0 = Math.Min(1.2 + Math.Log10(Cu), 2.0#)
+                        Fstarz0 = Math.Min(Fstarz0, 2.0#)
                         Fstarzt = Math.Tan(phi)
                         FstarM = Find_VALinBetweenX(del_z, 0.0#, Fstarz0, zt, Fstarzt)
                     Else
