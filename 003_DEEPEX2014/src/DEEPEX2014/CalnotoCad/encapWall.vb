@@ -1872,13 +1872,13 @@ Namespace DEEPEX2014.CalnotoCad
             Dim alpha As Double = thisSheetPile.Alpha
             Dim Tf As Double = parentDS.convDXtoBig(thisSheetPile.Tf)
             Dim Tw As Double = parentDS.convDXtoBig(thisSheetPile.Tw)
-            Dim p1 As sVertexType, p0 As sVertexType, asdw1 As Double, asdw2 As Double
+            Dim p1 As sVertexType, p0 As sVertexType, lockInset As Double, asdw2 As Double
 
             If parentDS.getUnitSystem = UnitSystem.British Then
-                asdw1 = 0.283
+                lockInset = 0.283
                 asdw2 = 0.083333333333
             Else
-                asdw1 = 0.0862584
+                lockInset = 0.0862584
                 asdw2 = 0.0254
             End If
 
@@ -1902,8 +1902,8 @@ Namespace DEEPEX2014.CalnotoCad
                         p1 = New sVertexType(insertPnt.x + h / 2, insertPnt.y) : p0 = New sVertexType(insertPnt.x - h / 2, insertPnt.y + b)
                         l1 = New slineType(p1.x, p1.y + b / 2, p1.x, p1.y, layerName_Walls, "ByLayer")
                         l2 = New slineType(p0.x, p0.y - b / 2, p0.x, p0.y, layerName_Walls, "ByLayer")
-                        l5 = New slineType(p1.x, p1.y + asdw1, p0.x, p1.y + asdw1, "0", "ByLayer")
-                        l4 = New slineType(p1.x, p0.y - asdw1, p0.x, p0.y - asdw1, "0", "ByLayer")
+                        l5 = New slineType(p1.x, p1.y + lockInset, p0.x, p1.y + lockInset, "0", "ByLayer")
+                        l4 = New slineType(p1.x, p0.y - lockInset, p0.x, p0.y - lockInset, "0", "ByLayer")
                         l3 = New slineType(p2.themA_deg(-alpha, h), p2.themA_deg(-180 - alpha, h), "0", "ByLayer")
                         l6 = l3.calcOffset(-Tw * 1.5)
                         l7 = l3.calcOffset(-Tw * 0.5)
@@ -1914,8 +1914,8 @@ Namespace DEEPEX2014.CalnotoCad
                         scale2 = -1 : alpha = -alpha
                         l2 = New slineType(p1.x, p1.y, p1.x, p1.y + b / 2, layerName_Walls, "ByLayer")
                         l1 = New slineType(p0.x, p0.y, p0.x, p0.y - b / 2, layerName_Walls, "ByLayer")
-                        l4 = New slineType(p1.x, p1.y + asdw1, p0.x, p1.y + asdw1, "0", "ByLayer")
-                        l5 = New slineType(p1.x, p0.y - asdw1, p0.x, p0.y - asdw1, "0", "ByLayer")
+                        l4 = New slineType(p1.x, p1.y + lockInset, p0.x, p1.y + lockInset, "0", "ByLayer")
+                        l5 = New slineType(p1.x, p0.y - lockInset, p0.x, p0.y - lockInset, "0", "ByLayer")
                         l3 = New slineType(p2.themA_deg(-alpha, h), p2.themA_deg(-180 - alpha, h), "0", "ByLayer")
                         l6 = l3.calcOffset(Tw * 0.5)
                         l7 = l3.calcOffset(Tw * 1.5)
@@ -1976,17 +1976,17 @@ Namespace DEEPEX2014.CalnotoCad
                         asdw2 = 0.0254
                     End If
                     ' In U sheets the lock inset from each end equals the web thickness Tw.
-                    asdw1 = Tw
+                    lockInset = Tw
                     Dim lV As slineType
                     Dim scale2 As Double = 1
 
                     If Not isAlternate Then
-                        p1 = New sVertexType(insertPnt.x, insertPnt.y + asdw1) : p0 = New sVertexType(insertPnt.x, insertPnt.y + b - asdw1)
+                        p1 = New sVertexType(insertPnt.x, insertPnt.y + lockInset) : p0 = New sVertexType(insertPnt.x, insertPnt.y + b - lockInset)
                         l2 = New slineType(insertPnt.x, insertPnt.y, insertPnt.x, insertPnt.y + b, layerName_Walls, "ByLayer")
                         l1 = New slineType(insertPnt.x - h / 2, insertPnt.y, insertPnt.x - h / 2, insertPnt.y + b, layerName_Walls, "ByLayer")
                         lV = New slineType(insertPnt.x - alphaW1, insertPnt.y, insertPnt.x - alphaW1, insertPnt.y + b, "0", "ByLayer")
                     Else
-                        p1 = New sVertexType(insertPnt.x, insertPnt.y + asdw1) : p0 = New sVertexType(insertPnt.x, insertPnt.y + b - asdw1)
+                        p1 = New sVertexType(insertPnt.x, insertPnt.y + lockInset) : p0 = New sVertexType(insertPnt.x, insertPnt.y + b - lockInset)
                         scale2 = -1 : alpha = -alpha
                         l2 = New slineType(insertPnt.x, insertPnt.y, insertPnt.x, insertPnt.y + b, layerName_Walls, "ByLayer")
                         l1 = New slineType(insertPnt.x + h / 2, insertPnt.y + b, insertPnt.x + h / 2, insertPnt.y, layerName_Walls, "ByLayer")
