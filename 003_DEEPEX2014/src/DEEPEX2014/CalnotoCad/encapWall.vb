@@ -1872,14 +1872,14 @@ Namespace DEEPEX2014.CalnotoCad
             Dim alpha As Double = thisSheetPile.Alpha
             Dim Tf As Double = parentDS.convDXtoBig(thisSheetPile.Tf)
             Dim Tw As Double = parentDS.convDXtoBig(thisSheetPile.Tw)
-            Dim p1 As sVertexType, p0 As sVertexType, lockInset As Double, asdw2 As Double
+            Dim p1 As sVertexType, p0 As sVertexType, lockInset As Double, inchLength As Double
 
             If parentDS.getUnitSystem = UnitSystem.British Then
                 lockInset = 0.283
-                asdw2 = 0.083333333333
+                inchLength = 0.083333333333
             Else
                 lockInset = 0.0862584
-                asdw2 = 0.0254
+                inchLength = 0.0254
             End If
 
             Select Case thisSheetPile.Shape
@@ -1922,7 +1922,7 @@ Namespace DEEPEX2014.CalnotoCad
                     End If
                     If foundDXF Then
                         Dim DXFcollIns As sBlockReference = New sBlockReference With {.blockName = nameDXF, .position = p1,
-                                                                                      .scale = New sVertexType(asdw2 * scale2, asdw2, 0)}
+                                                                                      .scale = New sVertexType(inchLength * scale2, inchLength, 0)}
                         DXFcollIns.blockName = nameDXF
                         parentDS.arrayRefs.rDrState.getProject.entities.addBlockRef(DXFcollIns)
                     Else
@@ -1945,8 +1945,8 @@ Namespace DEEPEX2014.CalnotoCad
                             p3 = lcross2.vertex(1) : p2_ = lcross4.vertex(0)
                         End If
                         Dim lock1Name As String = thisSheetPile.Interlock
-                        Dim lock1 As sPolylineType = renderLock(lock1Name & "_START", p1, p1_, p0_, asdw2 * scale2 * -1, asdw2)
-                        Dim lock2 As sPolylineType = renderLock(lock1Name & "_END", p0, p3, p2_, asdw2 * scale2, asdw2)
+                        Dim lock1 As sPolylineType = renderLock(lock1Name & "_START", p1, p1_, p0_, inchLength * scale2 * -1, inchLength)
+                        Dim lock2 As sPolylineType = renderLock(lock1Name & "_END", p0, p3, p2_, inchLength * scale2, inchLength)
                         ' The closed outline goes round the start lock, along one web face, round
                         ' the end lock and back along the other face. The alternate sheet visits
                         ' the crossing points in swapped order.
@@ -1970,10 +1970,10 @@ Namespace DEEPEX2014.CalnotoCad
                     Dim l1 As slineType, l2 As slineType, l3 As slineType, l4 As slineType, alphaW1 As Double
                     If parentDS.getUnitSystem = UnitSystem.British Then
                         alphaW1 = 0.08
-                        asdw2 = 0.083333333333
+                        inchLength = 0.083333333333
                     Else
                         alphaW1 = 0.024384
-                        asdw2 = 0.0254
+                        inchLength = 0.0254
                     End If
                     ' In U sheets the lock inset from each end equals the web thickness Tw.
                     lockInset = Tw
@@ -2010,10 +2010,10 @@ Namespace DEEPEX2014.CalnotoCad
                     Dim p122 As sVertexType, p022 As sVertexType
                     Dim p02 As sVertexType = lzz2.vertex(1), p12 As sVertexType = lcross22.vertex(1)
                     p122 = lzz1.vertex(1) : p022 = lcross21.vertex(1)
-                    Dim p3d1 As sPolylineType = renderLock("DHU_START", pa1, p122, p022, asdw2 * scale2, asdw2)
+                    Dim p3d1 As sPolylineType = renderLock("DHU_START", pa1, p122, p022, inchLength * scale2, inchLength)
                     ' The start lock is reversed so the outline enters it from the web side.
                     p3d1.reverse()
-                    Dim p3d2 As sPolylineType = renderLock("DHU_END", New sVertexType(pa1.x, pa1.y + b), p02, p12, -asdw2 * scale2, asdw2)
+                    Dim p3d2 As sPolylineType = renderLock("DHU_END", New sVertexType(pa1.x, pa1.y + b), p02, p12, -inchLength * scale2, inchLength)
                     p3d1.addVertex(lcross31.vertex(0))
                     p3d1.addVertex(lcross31.vertex(1))
                     p3d1.addVertexArray(p3d2.vertex)
