@@ -447,7 +447,7 @@ ByRef MySoils As List(Of Soil), ByRef tempUserCode As General_SoilCode, ByVal My
         Dim y1 As Double
         Dim x2 As Double
         Dim y2 As Double
-        Dim dfkh As Double
+        Dim xPoint As Double
         Dim dfk1 As Double
         Dim yEL As Double
         Dim xL1 As Double
@@ -462,7 +462,7 @@ ByRef MySoils As List(Of Soil), ByRef tempUserCode As General_SoilCode, ByVal My
             y1 = R.RL(j).yp(0)
             x2 = R.RL(j).xp(PC)
             y2 = R.RL(j).yp(PC)
-            dfkh = 0.5 * (x1 + x2)
+            xPoint = 0.5 * (x1 + x2)
             Sxveb = R.RL(j).sveb(PC / 2, n)
 
             For i = 0 To PC
@@ -480,7 +480,7 @@ ByRef MySoils As List(Of Soil), ByRef tempUserCode As General_SoilCode, ByVal My
                             R.RL(j).sxi(i, n) = 0
                             R.RL(j).sxj(i, n) = 0
                         Else
-                            dfkh = R.RL(j).xp(i)
+                            xPoint = R.RL(j).xp(i)
                             dfk1 = R.RL(j).yp(i)
                             yEL = R.RL(j).yp(i)
                             FoundOne = Find_RT_Xlimits_AtEL(R, yEL, xL1, xL2)
@@ -493,15 +493,15 @@ ByRef MySoils As List(Of Soil), ByRef tempUserCode As General_SoilCode, ByVal My
                                     ' left of the midpoint and facing +X, take left-side pressure.
                                     ' Points right of the midpoint facing -X take right-side
                                     ' pressure. Continue For skips the W.RES.x choice below.
-                                    If Math.Round(dfkh, 3) <= Math.Round(xL1, 3) And R.RL(j).xDir(i) <> 0 Then
+                                    If Math.Round(xPoint, 3) <= Math.Round(xL1, 3) And R.RL(j).xDir(i) <> 0 Then
                                         R.RL(j).sxi(i, n) = Set_RT_pressX_FromWall(True, R.RL(j).yp(i), W, n, False)
                                         R.RL(j).sxj(i, n) = Set_RT_pressX_FromWall(True, R.RL(j).yp(i), W, n, True)
                                         Continue For
-                                    ElseIf dfkh < (0.5 * (xL1 + xL2)) And R.RL(j).xDir(i) > 0 Then
+                                    ElseIf xPoint < (0.5 * (xL1 + xL2)) And R.RL(j).xDir(i) > 0 Then
                                         R.RL(j).sxi(i, n) = Set_RT_pressX_FromWall(True, R.RL(j).yp(i), W, n, False)
                                         R.RL(j).sxj(i, n) = Set_RT_pressX_FromWall(True, R.RL(j).yp(i), W, n, True)
                                         Continue For
-                                    ElseIf dfkh > (0.5 * (xL1 + xL2)) And R.RL(j).xDir(i) < 0 Then
+                                    ElseIf xPoint > (0.5 * (xL1 + xL2)) And R.RL(j).xDir(i) < 0 Then
                                         R.RL(j).sxi(i, n) = Set_RT_pressX_FromWall(False, R.RL(j).yp(i), W, n, True)
                                         R.RL(j).sxj(i, n) = Set_RT_pressX_FromWall(False, R.RL(j).yp(i), W, n, False)
                                         Continue For
@@ -517,10 +517,10 @@ ByRef MySoils As List(Of Soil), ByRef tempUserCode As General_SoilCode, ByVal My
                                         End If
                                     End If
                                 End If
-                                If dfkh <= W.RES.x And R.RL(j).xDir(i) <> 0 Then
+                                If xPoint <= W.RES.x And R.RL(j).xDir(i) <> 0 Then
                                     R.RL(j).sxi(i, n) = Set_RT_pressX_FromWall(True, R.RL(j).yp(i), W, n, True)
                                     R.RL(j).sxj(i, n) = Set_RT_pressX_FromWall(True, R.RL(j).yp(i), W, n, False)
-                                ElseIf dfkh >= W.RES.x And R.RL(j).xDir(i) <> 0 Then
+                                ElseIf xPoint >= W.RES.x And R.RL(j).xDir(i) <> 0 Then
                                     R.RL(j).sxi(i, n) = Set_RT_pressX_FromWall(False, R.RL(j).yp(i), W, n, True)
                                     R.RL(j).sxj(i, n) = Set_RT_pressX_FromWall(False, R.RL(j).yp(i), W, n, False)
                                 End If
@@ -533,7 +533,7 @@ ByRef MySoils As List(Of Soil), ByRef tempUserCode As General_SoilCode, ByVal My
             ' sxj at the last point is always zeroed. On the RES.x side, end values are cleared
             ' only where sveb is zero; otherwise sxi(0) and sxj(PC) are cleared.
             R.RL(j).sxj(PC, n) = 0
-            If dfkh <= W.RES.x Then
+            If xPoint <= W.RES.x Then
                 If R.RL(j).sveb(0, n) = 0 Then R.RL(j).sxj(0, n) = 0
                 If R.RL(j).sveb(PC, n) = 0 Then R.RL(j).sxi(PC, n) = 0
             Else
