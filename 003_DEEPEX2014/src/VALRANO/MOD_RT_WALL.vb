@@ -448,7 +448,7 @@ ByRef MySoils As List(Of Soil), ByRef tempUserCode As General_SoilCode, ByVal My
         Dim x2 As Double
         Dim y2 As Double
         Dim xPoint As Double
-        Dim dfk1 As Double
+        Dim yPoint As Double
         Dim yEL As Double
         Dim xL1 As Double
         Dim xL2 As Double
@@ -481,7 +481,7 @@ ByRef MySoils As List(Of Soil), ByRef tempUserCode As General_SoilCode, ByVal My
                             R.RL(j).sxj(i, n) = 0
                         Else
                             xPoint = R.RL(j).xp(i)
-                            dfk1 = R.RL(j).yp(i)
+                            yPoint = R.RL(j).yp(i)
                             yEL = R.RL(j).yp(i)
                             FoundOne = Find_RT_Xlimits_AtEL(R, yEL, xL1, xL2)
                             If R.RL(j).sveb(i, n) = 0 Then
