@@ -62,8 +62,8 @@ Partial Module Reports
                 ' Outside release builds, the path is cut after the "DEEP" folder so the Language
                 ' folder is found there, e.g. "C:\w\DEEP\bin\Debug" becomes "C:\w\DEEP"; a match
                 ' at index 0 is ignored.
-                Dim tmop As Integer = mainFolder.LastIndexOf("DEEP")
-                If tmop > 0 Then mainFolder = mainFolder.Remove(tmop + 4)
+                Dim deepIndex As Integer = mainFolder.LastIndexOf("DEEP")
+                If deepIndex > 0 Then mainFolder = mainFolder.Remove(deepIndex + 4)
             Else
                 ' Trailing backslash removed so "\Language\" is not doubled.
                 mainFolder = mainFolder.TrimEnd("\"c)
