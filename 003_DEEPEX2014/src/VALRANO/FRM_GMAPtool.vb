@@ -11,14 +11,14 @@ Public Class FRM_GMAPtool
             Width = MyWidth
             Height = MyHeight
         End If
-        dpfc = MyPos
+        focusPT = MyPos
         MyZoomLev = MyZoom
         IsLatLongPos = IsLatLong
         MyViewFl = ViewFiltrs
         MyMaxDist = MaxDist
 
         Dim grTool = GMP.CreateGraphics
-        ProjectPlanDraw.GenerateGMAPimage(Project3D, Project3D.StageNumber, MySite, GMP.Width, GMP.Height, dpfc, IsLatLongPos, MaxDist, GMP, grTool, True, MyZoomLev, ViewFiltrs, False, False)
+        ProjectPlanDraw.GenerateGMAPimage(Project3D, Project3D.StageNumber, MySite, GMP.Width, GMP.Height, focusPT, IsLatLongPos, MaxDist, GMP, grTool, True, MyZoomLev, ViewFiltrs, False, False)
         grTool.Dispose()
         Timer1.Start()
 
@@ -30,7 +30,7 @@ Public Class FRM_GMAPtool
 
     End Sub
 
-    Dim dpfc As New Dpoint
+    Dim focusPT As New Dpoint
 
 
     Public imgBack As Image
@@ -59,7 +59,7 @@ Public Class FRM_GMAPtool
 
     Private Sub GMapCtrl_Paint(sender As Object, e As PaintEventArgs) Handles GMP.Paint
         If TilesLoaded = True Then
-            ProjectPlanDraw.GenerateGMAPimage(Project3D, Project3D.StageNumber, MySite, GMP.Width, GMP.Height, dpfc, IsLatLongPos, MyMaxDist, GMP, e.Graphics, False, MyZoomLev, MyViewFl, False, False)
+            ProjectPlanDraw.GenerateGMAPimage(Project3D, Project3D.StageNumber, MySite, GMP.Width, GMP.Height, focusPT, IsLatLongPos, MyMaxDist, GMP, e.Graphics, False, MyZoomLev, MyViewFl, False, False)
             If imgBack IsNot Nothing Then
                 IsDrawn = True
             End If
@@ -94,7 +94,7 @@ Public Class FRM_GMAPtool
                 Dim br As Brush = New SolidBrush(Color.FromArgb(150, Color.White))
                 gr.FillRectangle(br, rec)
 
-                ProjectPlanDraw.GenerateGMAPimage(Project3D, Project3D.StageNumber, MySite, GMP.Width, GMP.Height, dpfc, IsLatLongPos, MyMaxDist, GMP, gr, False, MyZoomLev, MyViewFl, False, False)
+                ProjectPlanDraw.GenerateGMAPimage(Project3D, Project3D.StageNumber, MySite, GMP.Width, GMP.Height, focusPT, IsLatLongPos, MyMaxDist, GMP, gr, False, MyZoomLev, MyViewFl, False, False)
                 br.Dispose()
                 gr.Dispose()
                 IsDrawn = True
