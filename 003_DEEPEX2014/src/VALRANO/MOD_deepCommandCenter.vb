@@ -638,12 +638,12 @@ CONT_ROK:
 
             If Not nsg = 5 Then
                 'main properties
-                Dim mypeut As Integer = 1
+                Dim bondGraph As Integer = 1
                 Dim PLpeut As Integer = 1
                 Dim Bondcoef As Double = 1
                 Select Case nsg
                     Case 1
-                        mypeut = 3
+                        bondGraph = 3
                         PLpeut = 2
                     Case 3
                         Bondcoef = 1.45
@@ -659,7 +659,7 @@ CONT_ROK:
                 'get PL
                 Dim plmy As Double = EstimatePLfromSPT(nProposedSPT, DS.ProjectInfo.UnitSystem, PLpeut)
 
-                MySL.Bond = Bondcoef * Soil_EST_BondPL_Bustamante(plmy, DS.ProjectInfo.UnitSystem, mypeut)
+                MySL.Bond = Bondcoef * Soil_EST_BondPL_Bustamante(plmy, DS.ProjectInfo.UnitSystem, bondGraph)
 
                 MySL.Kz = EstimatePermeability(MyVC, DS.ProjectInfo)
 
