@@ -639,12 +639,12 @@ CONT_ROK:
             If Not nsg = 5 Then
                 'main properties
                 Dim bondGraph As Integer = 1
-                Dim PLpeut As Integer = 1
+                Dim plSoilType As Integer = 1
                 Dim Bondcoef As Double = 1
                 Select Case nsg
                     Case 1
                         bondGraph = 3
-                        PLpeut = 2
+                        plSoilType = 2
                     Case 3
                         Bondcoef = 1.45
                         MySL.PYmodel = 1
@@ -657,7 +657,7 @@ CONT_ROK:
                 If isLoess Then Bondcoef = 0.6
 
                 'get PL
-                Dim plmy As Double = EstimatePLfromSPT(nProposedSPT, DS.ProjectInfo.UnitSystem, PLpeut)
+                Dim plmy As Double = EstimatePLfromSPT(nProposedSPT, DS.ProjectInfo.UnitSystem, plSoilType)
 
                 MySL.Bond = Bondcoef * Soil_EST_BondPL_Bustamante(plmy, DS.ProjectInfo.UnitSystem, bondGraph)
 
