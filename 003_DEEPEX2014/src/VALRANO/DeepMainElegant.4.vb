@@ -397,9 +397,9 @@ Partial Public Class DeepMainElegant
         MyBackUp.BackUpProject(Project3D, 28, Nothing)
         Dim M As New FRM_GenericInput("Min offset from top", "Depth to top of walls to remove anchors", CStr(defminoffset))
         If M.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
-        Dim myminoffgine As String = M.getValue
-        If myminoffgine <> "" Then
-            If Not Double.TryParse(myminoffgine, minoffset) Then
+        Dim minOffsetText As String = M.getValue
+        If minOffsetText <> "" Then
+            If Not Double.TryParse(minOffsetText, minoffset) Then
                 MsgBox("Invalid offset", vbOKOnly, MyProgName + ": Error")
                 Exit Sub
             End If
