@@ -1095,7 +1095,7 @@ Public Module MOD_SubwayOperationalCost
         ''' <remarks></remarks>
         Public Function GenerateTable(ByVal cur1 As String, ByVal ReportTypeNumber As Integer) As String(,)
             Dim col1 As Integer = 1 + Me.Yearly.Count
-            Dim heds As Integer = 2
+            Dim digits As Integer = 2
             Dim ColQty As Integer = 10
             ' Arrays are indexed (column, row) and VB bounds are inclusive, so this is 11 columns
             ' by Yearly.Count + 2 rows: the header, the lifetime totals, then one row per year.
@@ -1124,30 +1124,30 @@ Public Module MOD_SubwayOperationalCost
             c = c + 1
             ' The label counts the yearly entries; it does not read their YearNumber values.
             _Table(0, c) = "From 1 to " & CStr(Yearly.Count)
-            _Table(1, c) = CStr(Math.Round(Me.TOTAL.TotalAnnualCost / multfactor, heds))
-            _Table(2, c) = CStr(Math.Round(Me.TOTAL.TrainPurchaseCost / multfactor, heds))
-            _Table(3, c) = CStr(Math.Round(Me.TOTAL.TrainTotalOperatingCost / multfactor, heds))
-            _Table(4, c) = CStr(Math.Round(Me.TOTAL.TrainTravelCost / multfactor, heds))
-            _Table(5, c) = CStr(Math.Round(Me.TOTAL.TrainMaintainanceCost / multfactor, heds))
-            _Table(6, c) = CStr(Math.Round(Me.TOTAL.StationOperationalCost / multfactor, heds))
-            _Table(7, c) = CStr(Math.Round(Me.TOTAL.StationMaintenanceCost / multfactor, heds))
-            _Table(8, c) = CStr(Math.Round(Me.TOTAL.TunnelMaintenanceCost / multfactor, heds))
-            _Table(9, c) = CStr(Math.Round(Me.TOTAL.OtherOperationalCosts / multfactor, heds))
-            _Table(10, c) = CStr(Math.Round(Me.TOTAL.TotalRevenue / multfactor, heds))
+            _Table(1, c) = CStr(Math.Round(Me.TOTAL.TotalAnnualCost / multfactor, digits))
+            _Table(2, c) = CStr(Math.Round(Me.TOTAL.TrainPurchaseCost / multfactor, digits))
+            _Table(3, c) = CStr(Math.Round(Me.TOTAL.TrainTotalOperatingCost / multfactor, digits))
+            _Table(4, c) = CStr(Math.Round(Me.TOTAL.TrainTravelCost / multfactor, digits))
+            _Table(5, c) = CStr(Math.Round(Me.TOTAL.TrainMaintainanceCost / multfactor, digits))
+            _Table(6, c) = CStr(Math.Round(Me.TOTAL.StationOperationalCost / multfactor, digits))
+            _Table(7, c) = CStr(Math.Round(Me.TOTAL.StationMaintenanceCost / multfactor, digits))
+            _Table(8, c) = CStr(Math.Round(Me.TOTAL.TunnelMaintenanceCost / multfactor, digits))
+            _Table(9, c) = CStr(Math.Round(Me.TOTAL.OtherOperationalCosts / multfactor, digits))
+            _Table(10, c) = CStr(Math.Round(Me.TOTAL.TotalRevenue / multfactor, digits))
 
             For Each n In Me.Yearly
                 c = c + 1
                 _Table(0, c) = CStr(n.YearNumber)
-                _Table(1, c) = CStr(Math.Round(n.TotalAnnualCost / multfactor, heds))
-                _Table(2, c) = CStr(Math.Round(n.TrainPurchaseCost / multfactor, heds))
-                _Table(3, c) = CStr(Math.Round(n.TrainTotalOperatingCost / multfactor, heds))
-                _Table(4, c) = CStr(Math.Round(n.TrainTravelCost / multfactor, heds))
-                _Table(5, c) = CStr(Math.Round(n.TrainMaintainanceCost / multfactor, heds))
-                _Table(6, c) = CStr(Math.Round(n.StationOperationalCost / multfactor, heds))
-                _Table(7, c) = CStr(Math.Round(n.StationMaintenanceCost / multfactor, heds))
-                _Table(8, c) = CStr(Math.Round(n.TunnelMaintenanceCost / multfactor, heds))
-                _Table(9, c) = CStr(Math.Round(n.OtherOperationalCosts / multfactor, heds))
-                _Table(10, c) = CStr(Math.Round(n.TotalRevenue / multfactor, heds))
+                _Table(1, c) = CStr(Math.Round(n.TotalAnnualCost / multfactor, digits))
+                _Table(2, c) = CStr(Math.Round(n.TrainPurchaseCost / multfactor, digits))
+                _Table(3, c) = CStr(Math.Round(n.TrainTotalOperatingCost / multfactor, digits))
+                _Table(4, c) = CStr(Math.Round(n.TrainTravelCost / multfactor, digits))
+                _Table(5, c) = CStr(Math.Round(n.TrainMaintainanceCost / multfactor, digits))
+                _Table(6, c) = CStr(Math.Round(n.StationOperationalCost / multfactor, digits))
+                _Table(7, c) = CStr(Math.Round(n.StationMaintenanceCost / multfactor, digits))
+                _Table(8, c) = CStr(Math.Round(n.TunnelMaintenanceCost / multfactor, digits))
+                _Table(9, c) = CStr(Math.Round(n.OtherOperationalCosts / multfactor, digits))
+                _Table(10, c) = CStr(Math.Round(n.TotalRevenue / multfactor, digits))
             Next
             Return _Table
         End Function
@@ -1194,7 +1194,7 @@ Public Module MOD_SubwayOperationalCost
             ' Yearly.Count + 1 rows, a header and one row per year. Unlike GenerateTable there is
             ' no totals row, and with no years only the header is filled.
             Dim col1 As Integer = 1 + Me.Yearly.Count - 1
-            Dim heds As Integer = 2
+            Dim digits As Integer = 2
             Dim ColQty As Integer = 5
             Dim _Table(ColQty, col1) As String
 
