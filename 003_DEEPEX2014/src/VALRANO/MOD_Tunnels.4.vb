@@ -45,7 +45,7 @@ Partial Module MOD_Tunnels
             Dim Ytop As Double
             Dim i As Integer
             Dim R As Double
-            Dim bmaxx As Double = 0.5 * (xR + xL)
+            Dim xCentre As Double = 0.5 * (xR + xL)
             Ytop = yBot + Hwall
             pt.Clear()
             ' Walls go first, from the right wall top down, across the invert and up the left
@@ -62,7 +62,7 @@ Partial Module MOD_Tunnels
             R = (b ^ 2) / (8 * Hr) + Hr / 2
             Dim yCentre As Double = Ytop + Hroof - R
             Dim nP As Integer = 20
-            Dim ang12 As Double = FindAngle_From3Points(bmaxx, yCentre, xR, Ytop, xL, Ytop)
+            Dim ang12 As Double = FindAngle_From3Points(xCentre, yCentre, xR, Ytop, xL, Ytop)
             ' The arc starts at the left wall top and steps clockwise to the right wall top by
             ' ang12/nP. Starting i at 1 keeps the left wall top, already added, from being
             ' repeated.
@@ -70,7 +70,7 @@ Partial Module MOD_Tunnels
             Dim ang As Double
             For i = 1 To nP
                 ang = Astart - ang12 * i / nP
-                pt.Add(New Dpoint With {.X = bmaxx + R * Cos(ang), .Y = yCentre + R * Sin(ang)})
+                pt.Add(New Dpoint With {.X = xCentre + R * Cos(ang), .Y = yCentre + R * Sin(ang)})
             Next
         End Sub
         Public Function GenerateGraphicsPath(ByRef MyG As GraphSetting, ByRef xo As Integer, ByRef yo As Integer) As GraphicsPath
