@@ -538,7 +538,7 @@ Module MOD_SoilStatPoint
                 Case Is = Item_PI : Return " "
                 Case Is = Item_LL : Return " "
                 Case Is = Item_PL : Return " "
-                Case Is = Item_Wc : Return CStr("%")
+                Case Is = Item_Wc : Return "%"
                 Case Is = Item_rEUr : Return " "
                 Case Is = Item_mExp : Return " "
                 Case Is = Item_G0 : Return MyI.UnitS
