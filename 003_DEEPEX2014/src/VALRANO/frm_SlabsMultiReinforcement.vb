@@ -164,7 +164,7 @@ Public Class FRM_SlabsMultiReinforcement
                     ' Negative counts are stored as 0, and the cell is reset to 0.
                     If dv < 0 Then
                         dv = 0
-                        DGV_TOP.Item(2, iR).Value = CInt(0)
+                        DGV_TOP.Item(2, iR).Value = 0
                     End If
                     SL.RStop(iR).N = dv
                     SL.RStop(iR).Ast = Math.Round(SL.RStop(iR).R.Ast * SL.RStop(iR).N, 3)
@@ -178,7 +178,7 @@ Public Class FRM_SlabsMultiReinforcement
                     If dv < 0 Then
                         dv = 0
                         SL.RStop(iR).Ast = dv
-                        DGV_TOP.Item(3, iR).Value = CInt(0)
+                        DGV_TOP.Item(3, iR).Value = 0
                     End If
                     SL.RStop(iR).Ast = dv
             End Select
