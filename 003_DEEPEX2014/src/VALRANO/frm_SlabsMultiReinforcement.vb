@@ -247,7 +247,7 @@ Public Class FRM_SlabsMultiReinforcement
                     dv = CDbl(val)
                     If dv < 0 Then
                         dv = 0
-                        DGV_BOT.Item(2, iR).Value = CInt(0)
+                        DGV_BOT.Item(2, iR).Value = 0
                     End If
                     SL.RSbot(iR).N = dv
                     SL.RSbot(iR).Ast = Math.Round(SL.RSbot(iR).R.Ast * SL.RSbot(iR).N, 3)
@@ -258,7 +258,7 @@ Public Class FRM_SlabsMultiReinforcement
                     If dv < 0 Then
                         dv = 0
                         SL.RSbot(iR).Ast = dv
-                        DGV_BOT.Item(3, iR).Value = CInt(0)
+                        DGV_BOT.Item(3, iR).Value = 0
                     End If
                     SL.RSbot(iR).Ast = dv
             End Select
