@@ -208,7 +208,7 @@ Partial Module MOD_ResultsFile
             e += "* Wall " & MyWi.Name & ", table of soil spring data and results"
             ' PrintLine adds its own line end, so this title line is not closed with vbNewLine. In
             ' marker mode the START marker goes out together with the title.
-            PrintLine(nFILE, CStr(e))
+            PrintLine(nFILE, e)
             e = ""
             Try
                 ' SpLI sets the node upper bound. SpLJ, SpRI, SpRJ and RES.EL are indexed with the
@@ -227,7 +227,7 @@ Partial Module MOD_ResultsFile
                     e += "STAGES: " & Me.nST & vbNewLine
                     e += "NODES: " & nN
                 End If
-                PrintLine(nFILE, CStr(e))
+                PrintLine(nFILE, e)
                 e = ""
                 For i = 0 To nST
                     ' In marker mode each stage opens with a STAGE line and a TABLE header whose
@@ -324,7 +324,7 @@ Partial Module MOD_ResultsFile
                     e += "RJ.OCR"
                     ' Header lines built in marker mode already end with vbNewLine, so this single
                     ' PrintLine writes them together with the column row.
-                    PrintLine(nFILE, CStr(e))
+                    PrintLine(nFILE, e)
                     e = ""
                     For j = 0 To nN
                         e += MyW.RES.EL(j) & D
@@ -412,7 +412,7 @@ Partial Module MOD_ResultsFile
                         e += MyW.SpRJ(j).xMin(i) & D
                         e += MyW.SpRJ(j).xMax(i) & D
                         e += MyW.SpRJ(j).OCR(i)
-                        PrintLine(nFILE, CStr(e))
+                        PrintLine(nFILE, e)
                         e = ""
                     Next
                     ' END: TABLE stays in e after this stage. It reaches the file at the front of
@@ -435,7 +435,7 @@ Partial Module MOD_ResultsFile
                     e += "STAGES: " & nST & vbNewLine
                 End If
                 e += "* Soil spring results for this wall do not exist."
-                PrintLine(nFILE, CStr(e))
+                PrintLine(nFILE, e)
                 e = ""
                 ' This advances by the field's stage count plus one. The bar ends where a full run
                 ' would only when the field equals the stage upper bound.
@@ -449,7 +449,7 @@ Partial Module MOD_ResultsFile
             ' Print is used here, not PrintLine, because the pending text already ends with
             ' vbNewLine. Without markers e is empty at this point and nothing is written.
             If e <> "" Then
-                Print(nFILE, CStr(e))
+                Print(nFILE, e)
             End If
 
         End Sub
