@@ -96,7 +96,7 @@ Public Class FRM_SlabsMultiReinforcement
             DGV_TOP.Rows.Add()
             ' Cells are read from SL while the loop bounds come from S, so S must be SL.
             DGV_TOP.Item(0, n).Value() = SL.RStop(n).C.ToString
-            DGV_TOP.Item(1, n).Value() = CStr(SL.RStop(n).R.Name)
+            DGV_TOP.Item(1, n).Value() = SL.RStop(n).R.Name
             DGV_TOP.Item(2, n).Value() = SL.RStop(n).N.ToString
             DGV_TOP.Item(3, n).Value() = SL.RStop(n).Ast.ToString
         Next
@@ -105,7 +105,7 @@ Public Class FRM_SlabsMultiReinforcement
         For n = 0 To S.RSbot.GetUpperBound(0)
             DGV_BOT.Rows.Add()
             DGV_BOT.Item(0, n).Value() = SL.RSbot(n).C.ToString
-            DGV_BOT.Item(1, n).Value() = CStr(SL.RSbot(n).R.Name)
+            DGV_BOT.Item(1, n).Value() = SL.RSbot(n).R.Name
             DGV_BOT.Item(2, n).Value() = SL.RSbot(n).N.ToString
             DGV_BOT.Item(3, n).Value() = SL.RSbot(n).Ast.ToString
         Next
