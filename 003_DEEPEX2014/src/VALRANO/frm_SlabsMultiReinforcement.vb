@@ -202,7 +202,7 @@ Public Class FRM_SlabsMultiReinforcement
             Case 0
                 G.Item(iC, iR).Value = L.C.ToString
             Case 1
-                G.Item(iC, iR).Value = CStr(L.R.Name)
+                G.Item(iC, iR).Value = L.R.Name
             Case 2
                 G.Item(iC, iR).Value = L.N.ToString
             Case 3
