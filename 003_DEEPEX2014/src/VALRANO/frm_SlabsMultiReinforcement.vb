@@ -295,7 +295,7 @@ Public Class FRM_SlabsMultiReinforcement
             Dim n As Integer = IRTop
 
             DGV_TOP.Item(0, n).Value() = SL.RStop(n).C.ToString
-            DGV_TOP.Item(1, n).Value() = CStr(SL.RStop(n).R.Name)
+            DGV_TOP.Item(1, n).Value() = SL.RStop(n).R.Name
             DGV_TOP.Item(2, n).Value() = SL.RStop(n).N.ToString
             DGV_TOP.Item(3, n).Value() = SL.RStop(n).Ast.ToString
         Catch ex As Exception
