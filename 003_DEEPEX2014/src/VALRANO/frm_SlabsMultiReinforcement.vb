@@ -342,7 +342,7 @@ Public Class FRM_SlabsMultiReinforcement
             Dim n As Integer = IRBot
 
             DGV_BOT.Item(0, n).Value = SL.RSbot(n).C.ToString
-            DGV_BOT.Item(1, n).Value = CStr(SL.RSbot(n).R.Name)
+            DGV_BOT.Item(1, n).Value = SL.RSbot(n).R.Name
             DGV_BOT.Item(2, n).Value = SL.RSbot(n).N.ToString
             DGV_BOT.Item(3, n).Value = SL.RSbot(n).Ast.ToString
             Me.Invalidate()
