@@ -269,12 +269,12 @@ Partial Public Class FemSolver
                     Next
                 Next
 
-                Dim mjpj As New MathNet.Numerics.LinearAlgebra.Double.DenseVector(N0)
+                Dim lsqCoeffs As New MathNet.Numerics.LinearAlgebra.Double.DenseVector(N0)
                 ' EqMat is NfreeDofs by N0, so QR gives a least-squares solution.
-                mjpj = EqMat.QR().Solve(pnulstep)
+                lsqCoeffs = EqMat.QR().Solve(pnulstep)
                 For i = 0 To NfreeDofs - 1
                     For j = 0 To N0 - 1
-                        pnulstep(i) += Hmat(i, j) * mjpj(j) - Qmat(i, j) * mjpj(j)
+                        pnulstep(i) += Hmat(i, j) * lsqCoeffs(j) - Qmat(i, j) * lsqCoeffs(j)
                     Next
                 Next
 
@@ -429,11 +429,11 @@ Partial Public Class FemSolver
                     Next
                 Next
 
-                Dim mjpj As New MathNet.Numerics.LinearAlgebra.Double.DenseVector(N0)
-                mjpj = EqMat.QR().Solve(pnulstep)
+                Dim lsqCoeffs As New MathNet.Numerics.LinearAlgebra.Double.DenseVector(N0)
+                lsqCoeffs = EqMat.QR().Solve(pnulstep)
                 For i = 0 To NfreeDofs - 1
                     For j = 0 To N0 - 1
-                        pnulstep(i) += Hmat(i, j) * mjpj(j) - Qmat(i, j) * mjpj(j)
+                        pnulstep(i) += Hmat(i, j) * lsqCoeffs(j) - Qmat(i, j) * lsqCoeffs(j)
                     Next
                 Next
 
