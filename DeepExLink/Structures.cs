@@ -157,8 +157,7 @@ namespace DeepExLink
 
         public void AddVertex(Vertex v)
         {
-            PolylineVertexDx pv = v as PolylineVertexDx ?? new PolylineVertexDx(v.x, v.y, v.z);
-            VertexList.Add(pv);
+            VertexList.Add(v as PolylineVertexDx ?? new PolylineVertexDx(v.x, v.y, v.z));
         }
 
         public void AddVertexList(IEnumerable<Vertex> vertices)
