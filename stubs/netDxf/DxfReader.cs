@@ -136,8 +136,7 @@ namespace netDxf
             {
                 if (t.Item2 != null)
                 {
-                    var b = doc.Blocks[t.Item2] ?? doc.Blocks.Add(new Block(t.Item2));
-                    t.Item1.AssociatedBlock = b;
+                    t.Item1.AssociatedBlock = doc.Blocks[t.Item2] ?? doc.Blocks.Add(new Block(t.Item2));
                 }
                 doc.Layouts.Add(t.Item1);
             }
