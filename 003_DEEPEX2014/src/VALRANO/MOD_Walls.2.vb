@@ -11,7 +11,7 @@ Partial Module MOD_Walls
 
     Dim ii, jj, kk, N, IromELX(), TypeX() As Integer
     Dim ELX() As Double
-    Dim xX As Double
+    Dim gradeEL As Double
     Dim tempS As String
     Dim NE, Hs As Integer
     Dim Sstart As Integer = -1
@@ -76,16 +76,16 @@ Partial Module MOD_Walls
 
       Hs = MyST.SurfaceL.GetUpperBound(0)
       ' Grade is the lower of the left surface's last point and the right surface's first point.
-      ' If this Try fails, xX stays 0 for all later comparisons.
-      xX = Math.Min(MyST.SurfaceL(Hs).Y, MyST.SurfaceR(0).Y)
-      If xX < MyW.RES.Top And xX > MyW.RES.Top - MyW.RES.L Then 'minor wall side elevation exists inside
+      ' If this Try fails, gradeEL stays 0 for all later comparisons.
+      gradeEL = Math.Min(MyST.SurfaceL(Hs).Y, MyST.SurfaceR(0).Y)
+      If gradeEL < MyW.RES.Top And gradeEL > MyW.RES.Top - MyW.RES.L Then 'minor wall side elevation exists inside
         Sstart += 1
         ReDim Preserve IromELX(Sstart)
         ReDim Preserve TypeX(Sstart)
         ReDim Preserve ELX(Sstart)
-        ELX(Sstart) = xX
+        ELX(Sstart) = gradeEL
         TypeX(Sstart) = -1 'excavation grade
-        IromELX(Sstart) = Find_iAtEL(MyW, xX)
+        IromELX(Sstart) = Find_iAtEL(MyW, gradeEL)
       End If
     Catch ex As Exception
 
@@ -231,7 +231,7 @@ chkSameEl:
     ' A single segment gets identical values at both of its points.
     If NE = 1 Then
       N = 0
-      If ELX(N) > xX Then
+      If ELX(N) > gradeEL Then
         LuX(N) = LbBasic
         LuY(N) = LbBasic
         Lb(N) = LbBasic
@@ -251,7 +251,7 @@ chkSameEl:
       For ii = 0 To NE - 1
         ' A segment uses LbBasic only if its upper end is strictly above grade and its lower end
         ' is at or above grade.
-        If ELX(ii) > xX And ELX(ii + 1) >= xX Then
+        If ELX(ii) > gradeEL And ELX(ii + 1) >= gradeEL Then
           LuY(ii) = LbBasic
           Lb(ii) = LbBasic
 
@@ -268,7 +268,7 @@ chkSameEl:
       LuX(N) = ELX(NE) - (MyW.RES.Top - MyW.RES.L)
 
 
-      If ELX(N) > xX Then
+      If ELX(N) > gradeEL Then
         LuY(N) = LbBasic
         Lb(N) = LbBasic
       Else
@@ -302,7 +302,7 @@ chkSameEl:
 
 
       For ii = 1 To NE - 1
-        If ELX(ii) <= xX Then
+        If ELX(ii) <= gradeEL Then
           ' subgrade portion
           Try
             Lseg = ELX(ii) - ELX(ii + 1)
