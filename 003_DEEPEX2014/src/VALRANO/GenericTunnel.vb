@@ -1615,17 +1615,17 @@ Friend Class GenericTunnel
     ''' <summary>
     ''' Shoelace sum without wrap-around, so the list must end on its first point to describe a
     ''' closed outline. Abs makes the result independent of orientation. Example:
-    ''' (0,0),(1,0),(1,1),(0,1),(0,0) gives 1. x2 and x4 hold y values.
+    ''' (0,0),(1,0),(1,1),(0,1),(0,0) gives 1.
     ''' </summary>
     Friend Function calcArea(ByRef n As List(Of MeshNode)) As Double
         Dim area As Double = 0
         For i = 0 To n.Count - 2
             ' trapezpio formula with negative areas
             Dim x1 = n(i).x
-            Dim x2 = n(i).y
-            Dim x3 = n(i + 1).x
-            Dim x4 = n(i + 1).y
-            area = area + (x1 * x4) - (x3 * (x2))
+            Dim y1 = n(i).y
+            Dim x2 = n(i + 1).x
+            Dim y2 = n(i + 1).y
+            area = area + (x1 * y2) - (x2 * (y1))
 
         Next
         Return Math.Abs(area / 2)
