@@ -362,7 +362,7 @@ Public Class FRM_BearingPlates
 
             response = MsgBox(msg, style, Title)
             ' 6 is the Yes result of MsgBox.
-            If response <> 6 Then Exit Sub
+            If response <> MsgBoxResult.Yes Then Exit Sub
 
             If kSize = 0 Then
                 Enable_form(False)
