@@ -476,7 +476,7 @@ Partial Public Class FRM_Tiebacks
                 response = MsgBox(Msg, MsgBoxStyle.OkCancel, MyProgName & ": Unreasonable densification factor")
                 ' 1 is the OK result, which keeps the value. Cancel throws, which cancels
                 ' validation and shows the message on the control.
-                If response = 1 Then
+                If response = MsgBoxResult.Ok Then
                 Else
                     Throw (New Exception(Msg))
                 End If
