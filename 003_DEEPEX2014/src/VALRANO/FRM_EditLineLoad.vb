@@ -339,7 +339,7 @@ Public Class FRM_EditLineLoad
                     ans = MsgBox(msg, MsgBoxStyle.OkCancel, MyProgName & ": WARNING")
                 End If
 
-                If ans = 1 Then
+                If ans = MsgBoxResult.Ok Then
                     GetValues = True
                     .DesignSections(nSectionCur).IsCalculated = False
                     ' Besides the section flag, only the current stage's result flag is cleared.
