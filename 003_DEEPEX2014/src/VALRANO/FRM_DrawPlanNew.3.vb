@@ -230,7 +230,7 @@ Partial Public Class FRM_DrawPlanNew
 
             ANS = MsgBox(MyWarning, MsgBoxStyle.YesNo, msgHeader)
 
-            If ANS = 6 Then
+            If ANS = MsgBoxResult.Yes Then
                 ' This flag stays set for the whole deletion and is cleared once the tabs are
                 ' updated.
                 UserIsDeletingStagesNow = True
