@@ -277,7 +277,7 @@ Partial Public Class FRM_DrawPlanNew
             Dim msgHeader = MyProgName & ":  Warning insert stage?"
 
             ANS = MsgBox(MyWarning, MsgBoxStyle.YesNo, msgHeader)
-            If ANS = 6 Then
+            If ANS = MsgBoxResult.Yes Then
                 P3.InsertStage(YourStage)
 
 
