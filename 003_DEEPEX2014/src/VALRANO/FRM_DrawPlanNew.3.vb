@@ -164,7 +164,7 @@ Partial Public Class FRM_DrawPlanNew
             ANS1 = MsgBox(Ans, MsgBoxStyle.YesNoCancel, msgHeader)
         End If
 
-        If ANS1 = 6 Then
+        If ANS1 = MsgBoxResult.Yes Then
             FRM_3DFEM.UpdateStageTabs = True
 
             P3.AddStage()
