@@ -238,7 +238,7 @@ Public Class FRM_MomentLoad
                 End If
                 ' 1 is the OK result. With Cancel, GetValues stays False and the form still hides,
                 ' so nothing is saved.
-                If yn = 1 Then
+                If yn = MsgBoxResult.Ok Then
                     GetValues = True
                     ' Clears the calculated flags for the section and for its current stage.
                     .DesignSections(nSectionCur).IsCalculated = False
