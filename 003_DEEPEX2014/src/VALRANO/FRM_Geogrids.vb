@@ -315,7 +315,7 @@ Public Class FRM_Geogrids
                 Msg = Msg & "Would you like to proceed?"
                 MsgSel = MsgBox(Msg, MsgBoxStyle.YesNo, "WARNING: DELETE SECTION?")
                 ' 6 is the Yes result of MsgBox.
-                If MsgSel <> 6 Then
+                If MsgSel <> MsgBoxResult.Yes Then
                     Exit Sub
                 End If
 
