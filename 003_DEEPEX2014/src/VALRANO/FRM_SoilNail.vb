@@ -337,7 +337,7 @@ Partial Public Class FRM_SoilNail
             End If
             ' A return value of 1 is OK. On Cancel, GetValues stays False and no edits are
             ' applied.
-            If DRet = 1 Then
+            If DRet = MsgBoxResult.Ok Then
                 GetValues = True
                 P3.DesignSections(nSectionCur).IsCalculated = False
 
