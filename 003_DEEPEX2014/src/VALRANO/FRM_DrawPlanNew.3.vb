@@ -139,7 +139,7 @@ Partial Public Class FRM_DrawPlanNew
 
 
     Private Sub AddStageToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AddStageToolStripMenuItem.Click
-        Dim Ans = ""
+        Dim MyWarning = ""
         Dim P3 As MOD_3D_Project.Project3D_Deep = Project3D
         ' 6 is the Yes result. Starting with it lets the stage be added without a prompt when
         ' there are no results to lose.
@@ -152,16 +152,16 @@ Partial Public Class FRM_DrawPlanNew
             If (LangNumber = 1) Then
                 If (LangNumber = 1) Then
                     msgHeader = MyProgName & ":  Avviso"
-                    Ans = "Questa azione cancellerà i risultati dell’analisi precedente." & vbCrLf
-                    Ans = Ans & "Si desidera procedere?"
+                    MyWarning = "Questa azione cancellerà i risultati dell’analisi precedente." & vbCrLf
+                    MyWarning = MyWarning & "Si desidera procedere?"
                 End If
             Else
                 msgHeader = MyProgName & ":  Warning results will be reset"
-                Ans = "WARNING: THIS ACTION WILL RESET THE ANALYSIS RESULTS." & vbCrLf
-                Ans = Ans & "Do you want to proceed ?"
+                MyWarning = "WARNING: THIS ACTION WILL RESET THE ANALYSIS RESULTS." & vbCrLf
+                MyWarning = MyWarning & "Do you want to proceed ?"
             End If
 
-            ANS1 = MsgBox(Ans, MsgBoxStyle.YesNoCancel, msgHeader)
+            ANS1 = MsgBox(MyWarning, MsgBoxStyle.YesNoCancel, msgHeader)
         End If
 
         If ANS1 = MsgBoxResult.Yes Then
