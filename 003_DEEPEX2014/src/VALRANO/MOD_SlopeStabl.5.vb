@@ -39,7 +39,7 @@ Partial Module MOD_SlopeStabl
             Dim iA, iB, iC, iD, iE, iBreaak As Integer
 
             ' SUP_Type 3 adds no support forces.
-            If SL.SUP_Type = 3 Then Exit Sub
+            If SL.SUP_Type = CONSTANTS_E.Reinforcement_Calc_Type.IGNORE_SUPPORTS Then Exit Sub
 
             Try
                 For i = 0 To DS.Supports.Count - 1
