@@ -323,7 +323,7 @@ Partial Module MOD_SlopeStabl
                 Exit Sub
             End If
 
-            If SL.SUP_Type = 3 Then Exit Sub
+            If SL.SUP_Type = eTypeOfBearingSupport.LimitEquilibriumWinkler Then Exit Sub
 
 
             Try
