@@ -415,7 +415,7 @@ Partial Module MOD_SlopeStabl
 
             NailsAreInteresectedB = False
             If DS.SoilNails.Count = 0 Then Exit Sub
-            If SL.SUP_Type = 3 Then Exit Sub
+            If SL.SUP_Type = eTypeOfBearingSupport.LimitEquilibriumWinkler Then Exit Sub
 
             Try
                 ' The per-surface nail arrays are created only when they are Nothing, with one
