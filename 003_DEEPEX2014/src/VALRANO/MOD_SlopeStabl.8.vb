@@ -22,7 +22,7 @@ Partial Module MOD_SlopeStabl
 
             ' Inactive supports at stage MyN, and SUP_Type 3, return 0.
             If SP.IsActive(MyN) = False Then Exit Function
-            If SL.SUP_Type = 3 Then Exit Function
+            If SL.SUP_Type = CONSTANTS_E.Reinforcement_Calc_Type.IGNORE_SUPPORTS Then Exit Function
             Dim Mq As Double = 0
             Dim Mgeo As Double = 0
             Dim M_Momentperunit As Double = 0
