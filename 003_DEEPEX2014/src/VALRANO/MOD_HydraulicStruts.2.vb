@@ -123,7 +123,7 @@ Namespace DEEPEX2014
                     Esel = Efluid
                     ' A solid-shaft jack (type 1) keeps the steel over the full length and gives
                     ' the jack element the steel modulus instead of Efluid.
-                    If JackType = 1 Then
+                    If JackType = JackType_Mechanical Then
                         Lsteel = L
                         Esel = Esteel
                     End If
