@@ -397,7 +397,7 @@ Partial Module MODsoils
         End Sub
         Public Shared Function GenerateAnisotropyTable(ByRef L As List(Of StrengthAnisotropyLayer), ByRef SOIL_TYPE As Integer, ByRef MyI As ProjectInformation) As String(,)
             Dim I As Integer = 4
-            If SOIL_TYPE = 1 Then I = 5
+            If SOIL_TYPE = SOIL_TYPE_CLAY Then I = 5
             ' The first index is the field and the second is the layer, with column 0 holding
             ' headers. VB upper bounds leave one extra trailing column at Nothing.
             Dim T(I, L.Count + 1) As String
@@ -408,7 +408,7 @@ Partial Module MODsoils
             T(3, J) = "c (" + MyI.UnitC + ")"
             T(4, J) = GREEK_PHI + " (deg)"
             ' The Su row is added only for clay, which is SoilType 1.
-            If SOIL_TYPE = 1 Then
+            If SOIL_TYPE = SOIL_TYPE_CLAY Then
                 T(5, J) = "Su (" + MyI.UnitC + ")"
             End If
             For Each l1 In L
@@ -418,7 +418,7 @@ Partial Module MODsoils
                 T(1, J) = Math.Round(l1.AngleMax, 3)
                 T(3, J) = Math.Round(l1.c, MyI.RoundF)
                 T(4, J) = Math.Round(l1.FR, 3)
-                If SOIL_TYPE = 1 Then
+                If SOIL_TYPE = SOIL_TYPE_CLAY Then
                     T(5, J) = Math.Round(l1.Su, MyI.RoundF)
                 End If
 
