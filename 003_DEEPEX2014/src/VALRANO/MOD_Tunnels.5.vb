@@ -225,7 +225,7 @@ Partial Module MOD_Tunnels
 
         Public Sub AddExcavationStage(ByRef nSTART As Integer, ByRef e As ExtractionPerimeter, ByRef IncreaseStage As Boolean, ByVal OptAddInternalPressure As Boolean, ByVal InternalPressure As Double, ByRef UseVolLoss As Boolean, ByRef VolLoss As Double)
             Dim i As New ItemStageProperties
-            i.StageActiveState = 0
+            i.StageActiveState = ItemStageProperties.StageActiveState_Inactive
             i.MyN = nSTART
             If OptAddInternalPressure Then
                 i.UseInternalPressure = True
