@@ -243,7 +243,7 @@ Partial Module MOD_Tunnels
         End Sub
         Public Sub AddOuterLiningActivation(ByRef nSTART As Integer, ByRef e As ExtractionPerimeter, ByRef IncreaseStage As Boolean)
             Dim i As New ItemStageProperties
-            i.StageActiveState = 1
+            i.StageActiveState = ItemStageProperties.StageActiveState_Active
             i.MyN = nSTART
             e.StageProperties.Add(i)
             If IncreaseStage Then
