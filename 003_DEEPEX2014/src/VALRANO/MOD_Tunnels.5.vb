@@ -258,7 +258,7 @@ Partial Module MOD_Tunnels
         ''' </summary>
         Public Sub AddOuterLiningInactive(ByRef nSTART As Integer, ByRef e As ExtractionPerimeter, ByRef IncreaseStage As Boolean)
             Dim i As New ItemStageProperties
-            i.StageActiveState = 0
+            i.StageActiveState = ItemStageProperties.StageActiveState_Inactive
             i.MyN = nSTART
             e.StageProperties.Add(i)
             If IncreaseStage Then
