@@ -443,9 +443,9 @@ Partial Public Class DeepMainElegant
 
         ' Pressed sets mode 1 and released sets mode 0.
         If TOG_PILE_ABUT_MODE.Pressed Then
-            Project3D.DesignSections(nDS).PileAbutmentPileMODE = 1
+            Project3D.DesignSections(nDS).PileAbutmentPileMODE = DesignSection.PileAbutmentPileMODE_ULT
         Else
-            Project3D.DesignSections(nDS).PileAbutmentPileMODE = 0
+            Project3D.DesignSections(nDS).PileAbutmentPileMODE = DesignSection.PileAbutmentPileMODE_DEFAULT
         End If
 
         ' An upper bound above 0 means more than one design section exists, so the prompt appears
