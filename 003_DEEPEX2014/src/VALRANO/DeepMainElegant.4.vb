@@ -480,7 +480,7 @@ Partial Public Class DeepMainElegant
         If IsNothing(Project3D.systematic3d) Then Exit Sub
         ' The selected index is stored and drawn only when PostProcesstype is 2. Otherwise the
         ' click changes nothing beyond the soil toggle.
-        If Project3D.systematic3d.PostProcesstype = 2 Then
+        If Project3D.systematic3d.PostProcesstype = systematicFEMmodel3D.PostProcesstype_Results Then
             systematicFEMmodel3D.SoilFEMresults = ntagselected
             Update3DFEMgraphics()
         End If
