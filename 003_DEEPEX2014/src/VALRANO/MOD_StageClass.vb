@@ -1097,7 +1097,7 @@ Partial Module MOD_StageClass
                 S.Drive_AdaptiveApparent_mKa = GetTextToCharNew(e, ST, vbCrLf)
             Else
                 UseAdaptive = False
-                S.Drive_AdaptiveApparent_HtriangType = 1
+                S.Drive_AdaptiveApparent_HtriangType = Drive_AdaptiveApparent_HtriangType_PercentSupport
                 ' Math.Round(2/3, 3) gives 0.667.
                 S.Drive_AdaptiveApparent_HsupTop = Math.Round(2.0 / 3.0, 3)
                 S.Drive_AdaptiveApparent_HsupBot = Math.Round(2.0 / 3.0, 3)
