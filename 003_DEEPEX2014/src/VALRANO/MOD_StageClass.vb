@@ -1319,7 +1319,7 @@ Partial Module MOD_StageClass
             Else
                 ' Before 12.61, one method with equation 0 is added.
                 S.BasalFS_Methods.Add(New BasalFSmethod(0))
-                S.BasalFS_Methods(0).BasalFS_equation = 0
+                S.BasalFS_Methods(0).BasalFS_equation = BASALFS_Equation_Standard
             End If
             If MyVER >= 12.72 Then
                 ' When present, this replaces the mode derived from the 9.05 flag.
