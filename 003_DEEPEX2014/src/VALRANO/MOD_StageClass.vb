@@ -1480,7 +1480,7 @@ Partial Module MOD_StageClass
             If MyVER >= 19.12 Then
                 Me.WallConditions = GetTextToCharNew(e, ST, vbCrLf)
             Else
-                Me.WallConditions = 0
+                Me.WallConditions = WallConditions_General
             End If
             If MyVER >= 19.21 Then
                 Me.PerformConsolidation = GetTextToCharNew(e, ST, vbCrLf)
