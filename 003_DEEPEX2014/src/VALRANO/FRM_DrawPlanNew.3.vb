@@ -18,7 +18,7 @@ Partial Public Class FRM_DrawPlanNew
             Dim oldAnalType As Integer = Project3D.TunnelCostOptions.AnalysisType
             ' AnalysisType is forced to 1 for this estimate. The old value is restored after the
             ' Try block, so it comes back even when the calculation throws.
-            Project3D.TunnelCostOptions.AnalysisType = 1
+            Project3D.TunnelCostOptions.AnalysisType = MOD_TunnelCostEstimator.TunnelCostEstimator.AnalysisType_PlanningLevel
             Try
                 Dim subwayLine As MOD_SubwayAlignment.SubwayAlignment = Project3D.SubwayLines(objDetected.valSubwayLines(0))
                 Dim costs As Double = Tunnel3DCostCalculator.CostTunnelSubwayAlignmentLine(subwayLine, Project3D)
