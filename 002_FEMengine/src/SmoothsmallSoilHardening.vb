@@ -850,11 +850,11 @@ Public Class SmoothsmallSoilHardening
         Return True
     End Function
     Function SmoothCapV2(ByRef str() As Double, ByRef ptr As Double, ByRef dep() As Double, ByRef b() As Double) As Double
-        Dim dtllist As New List(Of Double)
+        Dim dltlist As New List(Of Double)
         Dim yieldlist As New List(Of Double)
         Dim dlt As Double = 0 'initial guess for delta lam
         For i As Integer = 0 To 100 'max number of iterations
-            dtllist.Add(dlt)
+            dltlist.Add(dlt)
             Dim pcTry As Double = pc + H_cap * dlt * CalcEvol(dep)
             Dim s(5) As Double
             s(0) = (str(0) - b(0) * dlt)
