@@ -84,8 +84,7 @@ Public Class hardeningOpt
     ''' gp are not carried over.
     ''' </summary>
     Public Function HStoHSaprox() As Object
-        Dim a As Object = New ExponentialOpt(MATid, E50ref * 2, m, sigmaref, Eurref, v, co, phi, psi, Kw)
-        Return a
+        Return New ExponentialOpt(MATid, E50ref * 2, m, sigmaref, Eurref, v, co, phi, psi, Kw)
     End Function
     ''' <summary>
     ''' Takes over stress, strain and pf from the other model. It then sets gp so the current stress
