@@ -1665,8 +1665,7 @@ finish:
     ''' changeMaterialsStrength, and fsCurrent with them. Stress, strain and gp are not copied.
     ''' </summary>
     Public Function CopyMat()
-        Dim a As Object = New hardeningOpt(MATid, E50ref, Eurref, m, sigmaref, v, co, phi, psi, Rf, Kw) With {.fsCurrent = fsCurrent}
-        Return a
+        Return New hardeningOpt(MATid, E50ref, Eurref, m, sigmaref, v, co, phi, psi, Rf, Kw) With {.fsCurrent = fsCurrent}
     End Function
     ''' <summary>
     ''' This returns the array itself, unlike getetot, so a caller's writes reach the committed
