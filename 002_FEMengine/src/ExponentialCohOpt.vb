@@ -493,8 +493,7 @@ Public Class ExponentialCohOpt
     ''' Built from the current co and ph, which include any strength reduction already applied.
     ''' </summary>
     Public Function CopyMat()
-        Dim otv As DruckerPragerOpt = New DruckerPragerOpt(MATid, E, v, co, ph, ps, Kw, TensionCUTOFF, False)
-        Return otv
+        Return New DruckerPragerOpt(MATid, E, v, co, ph, ps, Kw, TensionCUTOFF, False)
     End Function
 
     ''' <summary>
