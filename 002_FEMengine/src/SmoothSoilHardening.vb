@@ -728,8 +728,7 @@ Public Class SmoothSoilHardening
 
     'Cap Yield Surface
     Public Function isYieldingCap(ByVal s() As Double, ByRef p As Double, ByVal pcn As Double) As Boolean
-        Dim flag As Boolean = False
-        Return flag
+        Return False
 
     End Function
 
