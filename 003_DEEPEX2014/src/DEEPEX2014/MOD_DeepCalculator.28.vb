@@ -44,8 +44,8 @@ Partial Module MOD_DeepCalculator
         Dim Val2 As Double
         Dim EL2() As Double
         Dim L As Integer
-        Dim El_Max As Double
         Dim EL_min As Double
+        Dim El_Max As Double
         Dim kTOP As Integer
         Dim TestActive As Boolean
         Try
@@ -89,13 +89,13 @@ Partial Module MOD_DeepCalculator
         For j = 0 To EL2.GetUpperBound(0)
             EL2(j) = MyW.RES.EL(j)
         Next
-        ' After this loop El_Max holds the lowest EL and EL_min holds the highest. For example, EL
-        ' = {10, 5, -2} gives El_Max = -2 and EL_min = 10.
-        El_Max = 1.0E+100
-        EL_min = -1.0E+100
+        ' After this loop EL_min holds the lowest EL and El_Max holds the highest. For example, EL
+        ' = {10, 5, -2} gives EL_min = -2 and El_Max = 10.
+        EL_min = 1.0E+100
+        El_Max = -1.0E+100
         For i = 0 To El_Ubound
-            El_Max = Math.Min(El_Max, EL(i))
-            EL_min = Math.Max(EL_min, EL(i))
+            EL_min = Math.Min(EL_min, EL(i))
+            El_Max = Math.Max(El_Max, EL(i))
 
         Next
         ' kTOP is the last stage row of M. Stages beyond it, or beyond EL0_Ubound, are not
@@ -171,7 +171,7 @@ Partial Module MOD_DeepCalculator
             ' Result elevations outside the range already held are appended at the end. For
             ' example, with EL spanning 10 to -2, results at 12 or -5 are added. Appending breaks
             ' the decreasing order, which is why the sort follows.
-            If EL2(i) > EL_min Or EL2(i) < El_Max Then
+            If EL2(i) > El_Max Or EL2(i) < EL_min Then
                 El_Ubound = El_Ubound + 1
                 MustchangeEl = True
                 ReDim Preserve EL(El_Ubound)
