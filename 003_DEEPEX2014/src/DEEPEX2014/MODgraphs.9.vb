@@ -291,7 +291,7 @@ Partial Module MODgraphs
             v1sc = Yo + Math.Abs(MyG.Ymax - MyG.Ymin) * ScaleY
             h1sc = ixaxis1 + Math.Abs(MyG.Xmax - MyG.Xmin) * ScaleX
 
-            g.DrawLine(xaxispen, CInt(ixaxis1), CInt(jyaxis1), CInt(ixaxis2), CInt(jyaxis2))
+            g.DrawLine(xaxispen, ixaxis1, jyaxis1, ixaxis2, jyaxis2)
 
             'write x axes title
             If Not MyG.ReverseY Then
@@ -318,10 +318,10 @@ Partial Module MODgraphs
 
                 ixaxis1 = Xo + (xval - MyG.Xmin) * ScaleX
                 If MyG.UseMajorTickX Then
-                    g.DrawLine(xaxispen, CInt(ixaxis1), CInt(jyaxis1), CInt(ixaxis1), CInt(j))
+                    g.DrawLine(xaxispen, ixaxis1, jyaxis1, ixaxis1, j)
                 End If
                 If MyG.UseMajorGridX Then
-                    g.DrawLine(majorGridPen, CInt(ixaxis1), CInt(jyaxis1), CInt(ixaxis1), v1sc)
+                    g.DrawLine(majorGridPen, ixaxis1, jyaxis1, ixaxis1, v1sc)
                 End If
 
                 ' Values are labelled whenever either major ticks or major grid lines are on.
@@ -343,7 +343,7 @@ Partial Module MODgraphs
                     For fg = xval + MyG.MinorGridX To xval + MyG.MajorGridX - MyG.MinorGridX Step MyG.MinorGridX
                         ixaxis1 = Xo + (fg - MyG.Xmin) * ScaleX
                         If fg <= MyG.Xmax Then
-                            g.DrawLine(xaxispen, CInt(ixaxis1), CInt(jyaxis1), CInt(ixaxis1), CInt(spazio))
+                            g.DrawLine(xaxispen, ixaxis1, jyaxis1, ixaxis1, spazio)
                         End If
                     Next
 
@@ -355,7 +355,7 @@ Partial Module MODgraphs
                     For fg = xval + MyG.MinorGridX To xval + MyG.MajorGridX - MyG.MinorGridX Step MyG.MinorGridX
                         If fg <= MyG.Xmax Then
                             ixaxis1 = Xo + (fg - MyG.Xmin) * ScaleX
-                            g.DrawLine(minorgridpen, CInt(ixaxis1), CInt(jyaxis1), CInt(ixaxis1), v1sc)
+                            g.DrawLine(minorgridpen, ixaxis1, jyaxis1, ixaxis1, v1sc)
                         End If
                     Next
                 End If
@@ -372,11 +372,11 @@ Partial Module MODgraphs
             jyaxis1 = Yo ''Y coordinate of first point
             ixaxis2 = Xo ''X coordinate of second point
             jyaxis2 = Yo + Math.Abs(MyG.Ymax - MyG.Ymin) * ScaleY
-            g.DrawLine(xaxispen, CInt(ixaxis1), CInt(jyaxis1), CInt(ixaxis2), CInt(jyaxis2))
+            g.DrawLine(xaxispen, ixaxis1, jyaxis1, ixaxis2, jyaxis2)
             ' With the major Y grid on, a closing line at Xmax is drawn with the axis pen.
             dxval = Xo + (MyG.Xmax - MyG.Xmin) * ScaleX
             If MyG.UseMajorGridY Then
-                g.DrawLine(xaxispen, CInt(dxval), CInt(jyaxis1), CInt(dxval), CInt(jyaxis2))
+                g.DrawLine(xaxispen, dxval, jyaxis1, dxval, jyaxis2)
             End If
 
 
@@ -398,7 +398,7 @@ Partial Module MODgraphs
             'write the ticks on y axes
 
             yvalmin = MyG.Ymax
-            j = CInt(Yo)
+            j = Yo
 
             ixaxis2 = CInt(Xo + MyG.TickSizeY)
             dxval = CInt(Xo + MyG.TickSizeYmin)
@@ -444,15 +444,15 @@ Partial Module MODgraphs
         End If
         If Not MyG.ReverseY Then
             ixaxis1 = CInt(Xo) 'X coordinate of first point
-            jyaxis1 = CInt(Yo) ''Y coordinate of first point
+            jyaxis1 = Yo ''Y coordinate of first point
             ixaxis2 = CInt(Xo) ''X coordinate of second point
             ' jyaxis2 lies above Yo because ScaleY is negative here.
             jyaxis2 = CInt(Yo + Math.Abs(MyG.Ymax - MyG.Ymin) * ScaleY)
-            g.DrawLine(xaxispen, CInt(ixaxis1), CInt(jyaxis1), CInt(ixaxis2), CInt(jyaxis2))
+            g.DrawLine(xaxispen, ixaxis1, jyaxis1, ixaxis2, jyaxis2)
 
             dxval = CInt(Xo + (MyG.Xmax - MyG.Xmin) * ScaleX)
             If MyG.UseMajorGridY Then
-                g.DrawLine(xaxispen, CInt(dxval), CInt(jyaxis1), CInt(dxval), CInt(jyaxis2))
+                g.DrawLine(xaxispen, dxval, jyaxis1, dxval, jyaxis2)
             End If
             'write y axes title
             Dim ielle As Integer = MyG.Ytitle.IndexOf("(")
@@ -470,7 +470,7 @@ Partial Module MODgraphs
 
             'write the ticks
             yvalmin = MyG.Ymax
-            j = CInt(Yo)
+            j = Yo
 
             ixaxis2 = CInt(Xo + MyG.TickSizeY)
             dxval = CInt(Xo + MyG.TickSizeYmin)
