@@ -89,8 +89,8 @@ Partial Module MOD_ConcreteDetailSection
             g.FillPie(brush, CSng(Fx - ERint), CSng(Fy - ERint), CSng(2 * ERint), CSng(2 * ERint), 0, 90)
             g.FillPie(brush, CSng(Fx - ERint), CSng(Fy - ERint), CSng(2 * ERint), CSng(2 * ERint), 180, 90)
             Dim pen As New Pen(Fcolor)
-            g.DrawLine(pen, CSng(Fx), CSng(Fy - 2 * ER), CSng(Fx), CSng(Fy + 2 * ER))
-            g.DrawLine(pen, CSng(Fx - 2 * ER), CSng(Fy), CSng(Fx + 2 * ER), CSng(Fy))
+            g.DrawLine(pen, Fx, CSng(Fy - 2 * ER), Fx, CSng(Fy + 2 * ER))
+            g.DrawLine(pen, CSng(Fx - 2 * ER), Fy, CSng(Fx + 2 * ER), Fy)
             pen.Dispose()
             brush.Dispose()
         End Sub
@@ -106,8 +106,8 @@ Partial Module MOD_ConcreteDetailSection
             g.FillPie(brush, CSng(Fx - ERint), CSng(Fy - ERint), CSng(2 * ERint), CSng(2 * ERint), 0, 90)
             g.FillPie(brush, CSng(Fx - ERint), CSng(Fy - ERint), CSng(2 * ERint), CSng(2 * ERint), 180, 90)
             Dim pen As New Pen(Fcolor)
-            g.DrawLine(pen, CSng(Fx), CSng(Fy - 2 * ER), CSng(Fx), CSng(Fy + 2 * ER))
-            g.DrawLine(pen, CSng(Fx - 2 * ER), CSng(Fy), CSng(Fx + 2 * ER), CSng(Fy))
+            g.DrawLine(pen, Fx, CSng(Fy - 2 * ER), Fx, CSng(Fy + 2 * ER))
+            g.DrawLine(pen, CSng(Fx - 2 * ER), Fy, CSng(Fx + 2 * ER), Fy)
             pen.Dispose()
             brush.Dispose()
         End Sub
