@@ -356,7 +356,7 @@ Namespace DEEPEX2014
                 Dim j As Integer
                 MySUR.Add(New Surcharge)
                 Dim icount As Integer = MySUR.Count - 1
-                MySUR(icount).Name = CInt(icount)
+                MySUR(icount).Name = icount
 
 
                 Dim TempD As Double = MyX2
@@ -504,7 +504,7 @@ Namespace DEEPEX2014
                 Dim j As Integer
                 MySUR.Add(New Surcharge)
                 Dim icount As Integer = MySUR.Count - 1
-                MySUR(icount).Name = CInt(icount)
+                MySUR(icount).Name = icount
 
 
                 Dim TempD As Double = MyX2
