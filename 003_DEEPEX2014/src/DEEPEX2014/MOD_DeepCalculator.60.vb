@@ -233,11 +233,11 @@ Remove_Repeated_Trib:
         For i = 0 To NLayer
             For j = i To NLayer
                 If SupportEl(i) > SupportEl(j) Then
-                    Dim qwas As Integer = SupportEl(i)
+                    Dim swapEl As Integer = SupportEl(i)
                     Dim asdf As Integer = Supporti(i)
                     SupportEl(i) = SupportEl(j)
                     Supporti(i) = Supporti(j)
-                    SupportEl(j) = qwas
+                    SupportEl(j) = swapEl
                     Supporti(j) = asdf
                 End If
             Next
