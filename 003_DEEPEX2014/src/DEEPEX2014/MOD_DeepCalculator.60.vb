@@ -234,11 +234,11 @@ Remove_Repeated_Trib:
             For j = i To NLayer
                 If SupportEl(i) > SupportEl(j) Then
                     Dim swapEl As Integer = SupportEl(i)
-                    Dim asdf As Integer = Supporti(i)
+                    Dim swapSupport As Integer = Supporti(i)
                     SupportEl(i) = SupportEl(j)
                     Supporti(i) = Supporti(j)
                     SupportEl(j) = swapEl
-                    Supporti(j) = asdf
+                    Supporti(j) = swapSupport
                 End If
             Next
         Next
