@@ -54,7 +54,7 @@ Partial Module MOD_3D_Wizard
             iCtrWalers = WLS.Count - 1 - iNValidWales
             ' For SUPtype 6 only the wales are built and no support is placed.
             If SUPtype = 6 Then Exit Sub
-            Dim newreers As New List(Of Integer)
+            Dim newWaleIndices As New List(Of Integer)
             Dim nSup() As Integer
             ReDim Preserve nSup(iCtrWalers)
             Dim nSupMax As Integer = -1
@@ -63,7 +63,7 @@ Partial Module MOD_3D_Wizard
             ' First pass: it only counts offsets per new wale so that OFFSX can be sized. The
             ' offsets are computed again in the second pass.
             For i = iNValidWales To WLS.Count - 1
-                newreers.Add(i)
+                newWaleIndices.Add(i)
                 nSup(i - iNValidWales) = -1
 
                 DefineOK = False
@@ -405,9 +405,9 @@ Partial Module MOD_3D_Wizard
                     End If
                 End If
 
-                ' newreers holds every new wale index, not only those at re-entrant corners.
-                If newreers.Count > 0 Then
-                    Project3D_Utilities.StrutSmartGeneration.SetWalersSettingsForReEntrantCorners(newreers, WLS, P3.WallPerimeters, P3.NODES, P3.NODES_VAR, P3)
+                ' newWaleIndices holds every new wale index, not only those at re-entrant corners.
+                If newWaleIndices.Count > 0 Then
+                    Project3D_Utilities.StrutSmartGeneration.SetWalersSettingsForReEntrantCorners(newWaleIndices, WLS, P3.WallPerimeters, P3.NODES, P3.NODES_VAR, P3)
                 End If
 
             End If
