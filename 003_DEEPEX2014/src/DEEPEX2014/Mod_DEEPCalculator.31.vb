@@ -148,24 +148,24 @@ Partial Module MOD_DeepCalculator
                         ' 1.
                         If NsIndex < 6 Then mClayHere = 1
                         ' This is the H factor formulation
-                        Dim giouse As Double = (gH)
+                        Dim gHdivisor As Double = (gH)
                         Dim gamHyou As Double = (gH)
 
                         ' Soft, this is the H factor total formulation
                         If OptGHmethodSoftClays = 1 Then
-                            giouse = ghTOT
+                            gHdivisor = ghTOT
                             gamHyou = ghTOT
                         End If
                         ' soft with effective part
                         If OptGHmethodSoftClays = 2 Then
-                            ' Order matters: gamHyou takes the effective gH before giouse is
+                            ' Order matters: gamHyou takes the effective gH before gHdivisor is
                             ' switched to the total value.
-                            gamHyou = giouse
-                            giouse = ghTOT
+                            gamHyou = gHdivisor
+                            gHdivisor = ghTOT
                         End If
                         ' Option 0 example: gH = 100, c = 20, m = 0.4, DK = 0 gives 100 x (1 -
                         ' 0.32) = 68.
-                        PC = gamHyou * (1 - mClayHere * 4 * MyS.c(MyN) / giouse + DK)
+                        PC = gamHyou * (1 - mClayHere * 4 * MyS.c(MyN) / gHdivisor + DK)
                         tempECHO &= MySpaceS & "* Soft clay solution, max pressure pA1 = gH (1- " & Round(mClayHere, 3) & " x 4 x (c or Su)/gH +DK = " & vbNewLine
                         If OptRecordXML = True Then
                             Select Case OptGHmethodSoftClays
