@@ -395,9 +395,9 @@ maxindexfound:
                 Return finalAngAndRefs
             End If
 
-            Dim tust As Integer = -1
+            Dim angleIndex As Integer = -1
             For Each eleme In angRAD
-                tust = tust + 1
+                angleIndex = angleIndex + 1
                 Dim box1 As New List(Of sVertexType)
                 box1.Add(New sVertexType(-0.5 * LX, -0.5 * LY, 0.0))
                 box1.Add(New sVertexType(0.5 * LX, -0.5 * LY, 0.0))
@@ -418,8 +418,8 @@ maxindexfound:
                 Next
                 finalAngAndRefs(0).Add(eleme) 'add angle
                 Dim dummyVarX As New List(Of Double)
-                For ttx = 0 To roadref(tust).Count - 1
-                    dummyVarX.Add(roadref(tust)(ttx))
+                For ttx = 0 To roadref(angleIndex).Count - 1
+                    dummyVarX.Add(roadref(angleIndex)(ttx))
                 Next
                 finalAngAndRefs.Add(dummyVarX) 'add refrences 
 nextstep:
