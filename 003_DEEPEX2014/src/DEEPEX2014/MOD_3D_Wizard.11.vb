@@ -25,13 +25,13 @@ Partial Module MOD_3D_Wizard
 
             For Each s As MOD_SubwayAlignment.StationTemplate In u.Stations
                 If s.RelationToTunnelingWorks = 0 Then
-                    Dim vstram As List(Of Node3D) = s.GenerateNodes()
-                    If vstram IsNot Nothing Then
+                    Dim stationNodes As List(Of Node3D) = s.GenerateNodes()
+                    If stationNodes IsNot Nothing Then
                         Dim points As New List(Of Node3D)
-                        For [iN] As Integer = 0 To vstram.Count - 2
+                        For [iN] As Integer = 0 To stationNodes.Count - 2
                             ' Each station edge is applied in turn and vf is replaced by the
                             ' returned path, so later edges see the result of earlier ones.
-                            vf = Mod_Math.Path3D_Segment_Intersect_ListNewPath(vf, vstram([iN]), vstram([iN] + 1), points)
+                            vf = Mod_Math.Path3D_Segment_Intersect_ListNewPath(vf, stationNodes([iN]), stationNodes([iN] + 1), points)
                         Next
                     End If
                 End If
@@ -211,11 +211,11 @@ Partial Module MOD_3D_Wizard
 
             For Each s As MOD_SubwayAlignment.StationTemplate In u.Stations
                 If s.RelationToTunnelingWorks = 0 Then
-                    Dim vstram As List(Of Node3D) = s.GenerateNodes()
-                    If vstram IsNot Nothing Then
+                    Dim stationNodes As List(Of Node3D) = s.GenerateNodes()
+                    If stationNodes IsNot Nothing Then
                         Dim points As New List(Of Node3D)
-                        For [iN] As Integer = 0 To vstram.Count - 2
-                            vf = Mod_Math.Path3D_Segment_Intersect_ListNewPath(vf, vstram([iN]), vstram([iN] + 1), points)
+                        For [iN] As Integer = 0 To stationNodes.Count - 2
+                            vf = Mod_Math.Path3D_Segment_Intersect_ListNewPath(vf, stationNodes([iN]), stationNodes([iN] + 1), points)
                         Next
                     End If
                 End If
