@@ -381,14 +381,14 @@ Partial Module MODgraphs
 
 
             'write y axes title
-            Dim ielle As Integer = MyG.Ytitle.IndexOf("(")
+            Dim idxDim As Integer = MyG.Ytitle.IndexOf("(")
             Dim newcit As String
             ' A title such as "Depth (m)" is split before "(" so the unit goes on a second line. A
             ' "(" at index 0, or none at all, keeps the title on one line.
-            If ielle > 0 Then
-                newcit = MyG.Ytitle.Substring(0, ielle) & vbCrLf
+            If idxDim > 0 Then
+                newcit = MyG.Ytitle.Substring(0, idxDim) & vbCrLf
                 Dim lun As Integer = MyG.Ytitle.Length
-                newcit = newcit & MyG.Ytitle.Substring(ielle, lun - ielle)
+                newcit = newcit & MyG.Ytitle.Substring(idxDim, lun - idxDim)
             Else
                 newcit = MyG.Ytitle
             End If
@@ -455,12 +455,12 @@ Partial Module MODgraphs
                 g.DrawLine(xaxispen, dxval, jyaxis1, dxval, jyaxis2)
             End If
             'write y axes title
-            Dim ielle As Integer = MyG.Ytitle.IndexOf("(")
+            Dim idxDim As Integer = MyG.Ytitle.IndexOf("(")
             Dim newcit As String
-            If ielle > 0 Then
-                newcit = MyG.Ytitle.Substring(0, ielle) & vbCrLf
+            If idxDim > 0 Then
+                newcit = MyG.Ytitle.Substring(0, idxDim) & vbCrLf
                 Dim lun As Integer = MyG.Ytitle.Length
-                newcit = newcit & MyG.Ytitle.Substring(ielle, lun - ielle)
+                newcit = newcit & MyG.Ytitle.Substring(idxDim, lun - idxDim)
             Else
                 newcit = MyG.Ytitle
             End If
