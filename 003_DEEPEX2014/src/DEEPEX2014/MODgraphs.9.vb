@@ -382,19 +382,19 @@ Partial Module MODgraphs
 
             'write y axes title
             Dim idxDim As Integer = MyG.Ytitle.IndexOf("(")
-            Dim newcit As String
+            Dim titleText As String
             ' A title such as "Depth (m)" is split before "(" so the unit goes on a second line. A
             ' "(" at index 0, or none at all, keeps the title on one line.
             If idxDim > 0 Then
-                newcit = MyG.Ytitle.Substring(0, idxDim) & vbCrLf
+                titleText = MyG.Ytitle.Substring(0, idxDim) & vbCrLf
                 Dim lun As Integer = MyG.Ytitle.Length
-                newcit = newcit & MyG.Ytitle.Substring(idxDim, lun - idxDim)
+                titleText = titleText & MyG.Ytitle.Substring(idxDim, lun - idxDim)
             Else
-                newcit = MyG.Ytitle
+                titleText = MyG.Ytitle
             End If
 
             'write y axes title
-            g.DrawString(newcit, MyFontTitle, brush, CInt(ixaxis1 - 55), (jyaxis1 + jyaxis2) / 2)
+            g.DrawString(titleText, MyFontTitle, brush, CInt(ixaxis1 - 55), (jyaxis1 + jyaxis2) / 2)
             'write the ticks on y axes
 
             yvalmin = MyG.Ymax
@@ -456,17 +456,17 @@ Partial Module MODgraphs
             End If
             'write y axes title
             Dim idxDim As Integer = MyG.Ytitle.IndexOf("(")
-            Dim newcit As String
+            Dim titleText As String
             If idxDim > 0 Then
-                newcit = MyG.Ytitle.Substring(0, idxDim) & vbCrLf
+                titleText = MyG.Ytitle.Substring(0, idxDim) & vbCrLf
                 Dim lun As Integer = MyG.Ytitle.Length
-                newcit = newcit & MyG.Ytitle.Substring(idxDim, lun - idxDim)
+                titleText = titleText & MyG.Ytitle.Substring(idxDim, lun - idxDim)
             Else
-                newcit = MyG.Ytitle
+                titleText = MyG.Ytitle
             End If
 
             'write y axes title
-            g.DrawString(newcit, MyFontTitle, brush, CInt(ixaxis1 - 55), (jyaxis1 + jyaxis2) / 2)
+            g.DrawString(titleText, MyFontTitle, brush, CInt(ixaxis1 - 55), (jyaxis1 + jyaxis2) / 2)
 
             'write the ticks
             yvalmin = MyG.Ymax
