@@ -1,7 +1,7 @@
 Namespace DEEPEX2014
 Partial Module MODgraphs
     Public Sub DrawGraphAxesRECT(ByRef target As Object, ByVal Xo As Double, ByVal Yo As Integer, ByRef MyG As GraphSetting)
-        Dim g As Graphics, i As Integer, j As Integer, k As Integer, l As Integer, m As Integer, n As Integer, o As Integer, p As Integer, q As Integer, Xaxis As Double, Yaxis As Double, iCount As Integer, r As Integer, s As Integer, mytitle As String
+        Dim g As Graphics, i As Integer, j As Integer, k As Integer, l As Integer, m As Integer, n As Integer, o As Integer, p As Integer, q As Integer, Xaxis As Double, Yaxis As Double, idxDim As Integer, r As Integer, s As Integer, mytitle As String
         g = target.Creategraphics
         Dim MyXscale As Double = MyG.ScaleX
         Dim MyYscale As Double = MyG.ScaleY
@@ -119,11 +119,11 @@ Partial Module MODgraphs
             MyFont = New Font("Tahoma", 12, FontStyle.Bold)
             ' Text from "(" onward moves to a second line, so "Depth (m)" becomes "Depth " over
             ' "(m)". A "(" at index 0, or none at all, keeps one line.
-            iCount = MyG.Ytitle.IndexOf("(")
-            If iCount > 0 Then
-                mytitle = MyG.Ytitle.Substring(0, iCount) + vbCrLf
+            idxDim = MyG.Ytitle.IndexOf("(")
+            If idxDim > 0 Then
+                mytitle = MyG.Ytitle.Substring(0, idxDim) + vbCrLf
                 r = MyG.Ytitle.Length
-                mytitle += MyG.Ytitle.Substring(iCount, r - iCount)
+                mytitle += MyG.Ytitle.Substring(idxDim, r - idxDim)
             Else
                 mytitle = MyG.Ytitle
             End If
@@ -181,11 +181,11 @@ Partial Module MODgraphs
 
             MyFont.Dispose()
             MyFont = New Font("Tahoma", 12, FontStyle.Bold)
-            iCount = MyG.Ytitle.IndexOf("(")
-            If iCount > 0 Then
-                mytitle = MyG.Ytitle.Substring(0, iCount) + vbCrLf
+            idxDim = MyG.Ytitle.IndexOf("(")
+            If idxDim > 0 Then
+                mytitle = MyG.Ytitle.Substring(0, idxDim) + vbCrLf
                 r = MyG.Ytitle.Length
-                mytitle += MyG.Ytitle.Substring(iCount, r - iCount)
+                mytitle += MyG.Ytitle.Substring(idxDim, r - idxDim)
             Else
                 mytitle = MyG.Ytitle
             End If
