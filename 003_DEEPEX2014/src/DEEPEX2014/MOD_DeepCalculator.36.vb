@@ -17,7 +17,7 @@ Namespace DEEPEX2014
             Dim Kp As Double
             Dim FR As Double
             Dim DFR As Double
-            Dim slix As Integer
+            Dim iLastNode As Integer
             Dim temp1 As Double
             Dim temp2 As Double
             Dim B As Double
@@ -26,9 +26,9 @@ Namespace DEEPEX2014
             ' DR_Side -1 uses the left springs with BL, and 1 uses the right springs with BR. Any
             ' other value changes nothing.
             If DR_Side = -1 Then
-                slix = MyW.Nd
+                iLastNode = MyW.Nd
                 ' The loop runs to Nd inclusive, so BL, SpLI, SpLJ and SvL need Nd + 1 entries.
-                For i = 0 To slix
+                For i = 0 To iLastNode
                     B = MyW.BL(i)
                     If MyW.SpLI(i).IsActive(MyN) Then
                         ' A spring with zero friction keeps its R and Sp. The check also keeps
@@ -144,8 +144,8 @@ Namespace DEEPEX2014
 
             ' This mirrors the left-side block, using BR, SpRI, SpRJ and SvR.
             If DR_Side = 1 Then
-                slix = MyW.Nd
-                For i = 0 To slix
+                iLastNode = MyW.Nd
+                For i = 0 To iLastNode
                     B = MyW.BR(i)
                     If MyW.SpRI(i).IsActive(MyN) Then
                         If MyW.SpRI(i).Fr(MyN) > 0 Then
