@@ -366,8 +366,7 @@ NextStep3:
             ' carries nothing itself. Profiles add A × Fy without gConc, and their area is not
             ' taken from AC. Example: AC 0.5, AS 0.005, Fc 30, gConc 1.5 gives a concrete term of
             ' 0.495 × 20 = 9.9 before ConvFY.
-            Dim slutn As Double = ((AC - [AS]) * FYLS + [AS] * FYS) * MyI.ConvFY + SumBeams
-            Return slutn
+            Return ((AC - [AS]) * FYLS + [AS] * FYS) * MyI.ConvFY + SumBeams
         End Function
         ' For the ACI the pmax Cannot be generated dynamically based on the Fc of inidividual slices and T bars
         'So a unified Maximum Compression is calculated based on the aceptable code method
