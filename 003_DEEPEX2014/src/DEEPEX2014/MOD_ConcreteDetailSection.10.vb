@@ -403,8 +403,7 @@ NextStep3:
             ' Bar area is multiplied by zero, so GFRP bars only remove concrete area and add no
             ' capacity. Example: fc 30, Ac 0.5, Ast 0.005, no profiles, tied: 0.65 × 0.85 × 30 ×
             ' 0.495 = 8.205 before ConvFY.
-            Dim slutn As Double = myPHI * (0.85 * fc * (Ac - Ast) + 0 * Ast + SumBeamsComp) * MyI.ConvFY
-            Return slutn
+            Return myPHI * (0.85 * fc * (Ac - Ast) + 0 * Ast + SumBeamsComp) * MyI.ConvFY
         End Function
 
 
