@@ -559,8 +559,7 @@ Partial Module MOD_3D_Project
 
                 If closestTri IsNot Nothing Then
                     If closestTri.Count > 0 Then
-                        Dim pel As Double = nDTM.InterpolatePointElevationInTriangle(pvl.x, pvl.y, closestTri(0).id)
-                        Return pel
+                        Return nDTM.InterpolatePointElevationInTriangle(pvl.x, pvl.y, closestTri(0).id)
                     End If
                 End If
             End If
