@@ -72,8 +72,7 @@ Partial Module MOD_3D_Project
                     Dim iPer As Integer = -1
                     Dim iSeg As Integer = -1
 
-                    Dim ii = BracingLineUtilities.GetWallPerimeterAndSegByTag(A3.ConnectBracingLineTagStart, iPer, P3.WallPerimeters, iSeg)
-                    Return ii
+                    Return BracingLineUtilities.GetWallPerimeterAndSegByTag(A3.ConnectBracingLineTagStart, iPer, P3.WallPerimeters, iSeg)
 
                 Else
                     If A3.UseWale1 Then
