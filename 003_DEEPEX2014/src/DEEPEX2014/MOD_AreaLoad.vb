@@ -558,9 +558,8 @@ Public Module MOD_AreaLoad
                     mfF = mfUltimateMaxFactor
                 End If
             End If
-            Dim mftemp As Double = MyF * mfF
 
-            Return mftemp
+            Return MyF * mfF
 
         End Function
 
