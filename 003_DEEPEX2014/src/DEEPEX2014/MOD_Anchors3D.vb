@@ -2001,8 +2001,7 @@ Public Module MOD_Anchors3D
 					S = S & Math.Round(Me.MySupport.StressCheckMaxGEOGlobal, 3)
 					SS = SS & Math.Round(Me.MySupport.StressCheckMaxSTRGlobal, 3)
 			End Select
-			Dim SSS As String = S & vbCrLf & SS
-			Return SSS
+			Return S & vbCrLf & SS
 		End Function
 		''' <summary>
 		''' Columns 0 to 6; rows are one per stage, plus two header rows when requested. Example:
