@@ -348,8 +348,7 @@ Partial Class WizardDeepEX3D
                 ' An unknown tunnel section tag makes the station contribute nothing to the tunnel
                 ' network.
                 If TunnelType Is Nothing Then Return Nothing
-                Dim tempA As ItemLineSegment = GenerateTunnelItemFromRectSubwayStation(u, o, 0, P3, TunnelType)
-                Return tempA
+                Return GenerateTunnelItemFromRectSubwayStation(u, o, 0, P3, TunnelType)
             Case 2   'ELEVATED
         End Select
         Return Nothing
