@@ -89,9 +89,8 @@ Module MOD_CPT_Elsami_Fellenius
                 SfsKPA *= MOD_UnitConversions.UnitConvert(MyI.UnitSystem - 1).S / MOD_UnitConversions.UnitConvert(1).S
                 SqeMPA *= MOD_UnitConversions.UnitConvert(MyI.UnitSystem - 1).S / MOD_UnitConversions.UnitConvert(1).S
             End If
-            Dim soilProfileTMP As Integer = SoilProfiling(SfsKPA, SqeMPA)
 
-            Return soilProfileTMP
+            Return SoilProfiling(SfsKPA, SqeMPA)
         End Function
 
         Private Function SoilProfiling(fs, qe) As Integer
