@@ -376,8 +376,7 @@ reindex2:
         Else  'when fixity is placed, as opposed to virtual base at Mo=0
             For KK = 0 To iPeel - 1
                 m2s(KK) = FX_M1N(MyN, DL, EL, QL, ToeIndexes(KK), ToeIndexes(KK + 1), MyW)
-                Dim FxM1 As Double = FX_M1(MyN, DL, EL, QL, ToeIndexes(KK), ToeIndexes(KK + 1), MyW, Winst)
-                m2s(KK) = FxM1
+                m2s(KK) = FX_M1(MyN, DL, EL, QL, ToeIndexes(KK), ToeIndexes(KK + 1), MyW, Winst)
             Next KK
         End If
         ' 06/17/2019 new way to calculate
