@@ -395,8 +395,7 @@ reindex2:
         'Calculate M2 deflections 
         For KK = 1 To NBILIN
             m1s(KK) = FX_M2N(MyN, DL, EL, QL, ToeIndexes(KK - 1), ToeIndexes(KK), MyW)
-            Dim FxM2n As Double = FX_M2(MyN, DL, EL, QL, ToeIndexes(KK - 1), ToeIndexes(KK), MyW)
-            m1s(KK) = FxM2n
+            m1s(KK) = FX_M2(MyN, DL, EL, QL, ToeIndexes(KK - 1), ToeIndexes(KK), MyW)
         Next KK
         KK = KK
         'set updated m values for relaxation of unit displacements
