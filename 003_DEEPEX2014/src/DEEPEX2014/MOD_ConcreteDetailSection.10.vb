@@ -57,8 +57,7 @@ Partial Module MOD_ConcreteDetailSection
             ' For ACI, the top of the envelope and every later cap use the code limit instead of
             ' the section sum.
             If CD.IsACI Then
-                Dim TEMPPMAX As Double = ACI_ReturnMaxCompressionGFRP(Concrete(ConcMatIndex).Fc, IsSpiral, CS, MyI)
-                PMAX = TEMPPMAX
+                PMAX = ACI_ReturnMaxCompressionGFRP(Concrete(ConcMatIndex).Fc, IsSpiral, CS, MyI)
                 Nenv(enveMax) = PMAX
             End If
             For K As Integer = 0 To NinterValues
