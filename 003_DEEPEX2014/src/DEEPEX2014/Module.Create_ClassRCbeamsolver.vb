@@ -307,8 +307,7 @@ SetResult:
         Function IS456_2000_MinSpiralVolumeRatioUSunits(ByRef Ag As Double, ByRef Ac As Double, ByRef fcMPa As Double, ByRef FyMPa As Double) As Double
             Dim Ps_min As Double
             ' fy is capped at 415 MPa in this ratio.
-            Dim Ps_min2 As Double = Peak_Gr_Acc_Double_036 * ((Ag / Ac) - 1.0#) * fcMPa / Math.Min(FyMPa, 415.0#)
-            Ps_min = Ps_min2
+            Ps_min = Peak_Gr_Acc_Double_036 * ((Ag / Ac) - 1.0#) * fcMPa / Math.Min(FyMPa, 415.0#)
             Return Ps_min
         End Function
         '**********SHEAR STUFF********************
