@@ -789,7 +789,7 @@ Partial Module MODgraphs
         MyD(0).MyPen.Width = 2
         MyD(0).MyPen.DashStyle = DashStyle.Solid
         MyD(0).UseLine = True
-        MyD(0).MarkStyle = (4)
+        MyD(0).MarkStyle = MyMarkStyle.Circle
         MyD(0).MarkSize = (5)
         MyD(0).ForeColor = Color.Blue
         MyD(0).BackColor = Color.Empty
@@ -812,7 +812,7 @@ Partial Module MODgraphs
         MyD.MyPen.Width = 2
         MyD.MyPen.DashStyle = DashStyle.Solid
         MyD.UseLine = True
-        MyD.MarkStyle = (4)
+        MyD.MarkStyle = MyMarkStyle.Circle
         MyD.MarkSize = (5)
         MyD.ForeColor = Color.Blue
         MyD.BackColor = Color.Empty
