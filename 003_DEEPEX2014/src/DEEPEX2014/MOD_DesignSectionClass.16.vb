@@ -263,13 +263,13 @@ Start:
             SurfaceSettings(0).ForeColor = Color.Black
             SurfaceSettings(0).MarkSize = 5
             SurfaceSettings(0).UseBackColor = True
-            SurfaceSettings(0).MarkStyle = 5
+            SurfaceSettings(0).MarkStyle = MODgraphs.MyMarkStyle.Triangle
 
             SurfaceSettings(1).BackColor = Color.White
             SurfaceSettings(1).ForeColor = Color.Magenta
             SurfaceSettings(1).MarkSize = 0
             SurfaceSettings(1).UseBackColor = False
-            SurfaceSettings(1).MarkStyle = 0
+            SurfaceSettings(1).MarkStyle = MODgraphs.MyMarkStyle.Empty
             SurfaceSettings(1).UseLine = True
             ' The pen takes the colour at creation, so ForeColor has to be set first.
             SurfaceSettings(1).MyPen = New Pen(SurfaceSettings(1).ForeColor, 4)
@@ -282,7 +282,7 @@ Start:
             WaterSettings(0).ForeColor = Color.Black
             WaterSettings(0).MarkSize = 5
             WaterSettings(0).UseBackColor = True
-            WaterSettings(0).MarkStyle = 5
+            WaterSettings(0).MarkStyle = MODgraphs.MyMarkStyle.Triangle
 
 
             ReDim Preserve LayerLineSettings(0)
@@ -293,7 +293,7 @@ Start:
             LayerLineSettings(0).ForeColor = Color.Black
             LayerLineSettings(0).MarkSize = 5
             LayerLineSettings(0).UseBackColor = True
-            LayerLineSettings(0).MarkStyle = 5
+            LayerLineSettings(0).MarkStyle = MODgraphs.MyMarkStyle.Triangle
 
         End Sub
 
