@@ -104,7 +104,7 @@ Partial Module MOD_DesignSectionClass
             SurfaceSettings(0).MarkSize = 5
             SurfaceSettings(0).ShowYvalues = False
             SurfaceSettings(0).ShowXvalues = False
-            SurfaceSettings(0).MarkStyle = 4
+            SurfaceSettings(0).MarkStyle = MODgraphs.MyMarkStyle.Circle
             SurfaceSettings(0).MyPen = New Pen(Color.Black)
             SurfaceSettings(0).MyPen.Width = 2
 
