@@ -219,7 +219,7 @@ Partial Module MODwater
             DS.SurfaceSettings(1).ForeColor = Color.Magenta
             DS.SurfaceSettings(1).MarkSize = 0
             DS.SurfaceSettings(1).UseBackColor = False
-            DS.SurfaceSettings(1).MarkStyle = 0
+            DS.SurfaceSettings(1).MarkStyle = MODgraphs.MyMarkStyle.Empty
             DS.SurfaceSettings(1).UseLine = True
             DS.SurfaceSettings(1).MyPen = New Pen(DS.SurfaceSettings(1).ForeColor, 4)
             DS.SurfaceSettings(1).ShowXvalues = False
