@@ -279,7 +279,7 @@ NextStep3:
             Dim wmin As Double
             Dim wmax As Double
             Dim dist As Double
-            Dim neupr As New sNodeCl
+            Dim rebarNode As New sNodeCl
             Dim myfy As Double
             Dim ang2 As Double
             SNmaxT = S.clone
@@ -289,9 +289,9 @@ NextStep3:
             For k = 0 To SF.GetUpperBound(0)
                 found = Mod_Math.FindProjectionPointToLine(S.y, S.x, ang, SF(k).X, SF(k).Y, sProj.x, sProj.y) 'Find Cartesian Coordinates
                 If found Then
-                    neupr.x = SF(k).X
-                    neupr.y = SF(k).Y
-                    dist = DistanceBetweenNodes(sProj, neupr)
+                    rebarNode.x = SF(k).X
+                    rebarNode.y = SF(k).Y
+                    dist = DistanceBetweenNodes(sProj, rebarNode)
                     sProj.x = SF(k).X              'MOVE COORDINATES FROM RB.X TO RBCoord.X
                     sProj.y = SF(k).Y
                     I = NodePositionFromLine(sProj, S, ang)
