@@ -561,8 +561,8 @@ Module MOD_ABUTMENT_PILE_CALCS
             Dim PS As New PileAnalysisCalculator
             'calculate the non helical pile section capacity
             'needs to determine which stress point type (1, 2, 3, 4, 5) is applicable for the Master Pile.
-            Dim nStages As Integer = DS.GetNumberOfStages() 'Issue #90
-            Dim ULTRA As Boolean = False 'Issue #100
+            Dim nStages As Integer = DS.GetNumberOfStages()
+            Dim ULTRA As Boolean = False
             ' ULTRA is worked out only in mode 1. Once any stage uses a non-service code it stays
             ' True and applies to every stage's load.
             If DS.PileAbutmentPileMODE = 1 Then
