@@ -170,7 +170,7 @@ Partial Module MODgraphs
             ' MyOffset + MyTick/2.
             Dim y3 As Double = y0 + (MyOffset + MyTick) * Math.Sin(THETA3)
 
-            Dim bsbpp As New System.Drawing.PointF
+            Dim gradientStart As New System.Drawing.PointF
             Dim bsbpS As New System.Drawing.PointF
 
 
@@ -265,14 +265,14 @@ Partial Module MODgraphs
             End If
 
 
-            bsbpp.X = X5
-            bsbpp.Y = Y5
+            gradientStart.X = X5
+            gradientStart.Y = Y5
             bsbpS.X = X6
             bsbpS.Y = Y6
 
             ' Both ends use MyColor, so the brush paints one solid colour. Y6 is always 20 below
             ' Y5, so the two points never coincide, even for empty text.
-            Dim mybrush As System.Drawing.Drawing2D.LinearGradientBrush = New System.Drawing.Drawing2D.LinearGradientBrush(bsbpp, bsbpS, MyColor, MyColor)
+            Dim mybrush As System.Drawing.Drawing2D.LinearGradientBrush = New System.Drawing.Drawing2D.LinearGradientBrush(gradientStart, bsbpS, MyColor, MyColor)
 
             g.DrawString(MyText, MyFont1, mybrush, New System.Drawing.PointF(X5, Y5))
             myPen.Width = 1
@@ -421,7 +421,7 @@ Partial Module MODgraphs
             Dim x3 As Double = x0 + (MyOffset + MyTick) * Math.Cos(THETA3)
             Dim y3 As Double = y0 + (MyOffset + MyTick) * Math.Sin(THETA3)
 
-            Dim bsbpp As New System.Drawing.PointF
+            Dim gradientStart As New System.Drawing.PointF
             Dim bsbpS As New System.Drawing.PointF
 
 
@@ -502,12 +502,12 @@ Partial Module MODgraphs
             End If
 
 
-            bsbpp.X = X5
-            bsbpp.Y = Y5
+            gradientStart.X = X5
+            gradientStart.Y = Y5
             bsbpS.X = X6
             bsbpS.Y = Y6
 
-            Dim mybrush As System.Drawing.Drawing2D.LinearGradientBrush = New System.Drawing.Drawing2D.LinearGradientBrush(bsbpp, bsbpS, MyColor, MyColor)
+            Dim mybrush As System.Drawing.Drawing2D.LinearGradientBrush = New System.Drawing.Drawing2D.LinearGradientBrush(gradientStart, bsbpS, MyColor, MyColor)
 
             g.DrawString(MyText, MyFont, mybrush, New System.Drawing.PointF(X5, Y5))
             myPen.Width = 1
@@ -662,7 +662,7 @@ Partial Module MODgraphs
             Dim x3 As Double = x0 + (MyOffset + MyTick) * Math.Cos(THETA3)
             Dim y3 As Double = y0 + (MyOffset + MyTick) * Math.Sin(THETA3)
 
-            Dim bsbpp As New System.Drawing.PointF
+            Dim gradientStart As New System.Drawing.PointF
             Dim bsbpS As New System.Drawing.PointF
 
 
@@ -752,12 +752,12 @@ Partial Module MODgraphs
             End If
 
 
-            bsbpp.X = X5
-            bsbpp.Y = Y5
+            gradientStart.X = X5
+            gradientStart.Y = Y5
             bsbpS.X = X6
             bsbpS.Y = Y6
 
-            Dim mybrush As System.Drawing.Drawing2D.LinearGradientBrush = New System.Drawing.Drawing2D.LinearGradientBrush(bsbpp, bsbpS, MyColor, MyColor)
+            Dim mybrush As System.Drawing.Drawing2D.LinearGradientBrush = New System.Drawing.Drawing2D.LinearGradientBrush(gradientStart, bsbpS, MyColor, MyColor)
 
             g.DrawString(MyText, MyFont1, mybrush, New System.Drawing.PointF(X5, Y5))
             myPen.Width = 1
