@@ -171,7 +171,7 @@ Partial Module MODgraphs
             Dim y3 As Double = y0 + (MyOffset + MyTick) * Math.Sin(THETA3)
 
             Dim gradientStart As New System.Drawing.PointF
-            Dim bsbpS As New System.Drawing.PointF
+            Dim gradientEnd As New System.Drawing.PointF
 
 
             Dim MyFontSize As Integer = 10
@@ -267,12 +267,12 @@ Partial Module MODgraphs
 
             gradientStart.X = X5
             gradientStart.Y = Y5
-            bsbpS.X = X6
-            bsbpS.Y = Y6
+            gradientEnd.X = X6
+            gradientEnd.Y = Y6
 
             ' Both ends use MyColor, so the brush paints one solid colour. Y6 is always 20 below
             ' Y5, so the two points never coincide, even for empty text.
-            Dim mybrush As System.Drawing.Drawing2D.LinearGradientBrush = New System.Drawing.Drawing2D.LinearGradientBrush(gradientStart, bsbpS, MyColor, MyColor)
+            Dim mybrush As System.Drawing.Drawing2D.LinearGradientBrush = New System.Drawing.Drawing2D.LinearGradientBrush(gradientStart, gradientEnd, MyColor, MyColor)
 
             g.DrawString(MyText, MyFont1, mybrush, New System.Drawing.PointF(X5, Y5))
             myPen.Width = 1
@@ -422,7 +422,7 @@ Partial Module MODgraphs
             Dim y3 As Double = y0 + (MyOffset + MyTick) * Math.Sin(THETA3)
 
             Dim gradientStart As New System.Drawing.PointF
-            Dim bsbpS As New System.Drawing.PointF
+            Dim gradientEnd As New System.Drawing.PointF
 
 
             Dim MyFontSize As Integer = 10
@@ -504,10 +504,10 @@ Partial Module MODgraphs
 
             gradientStart.X = X5
             gradientStart.Y = Y5
-            bsbpS.X = X6
-            bsbpS.Y = Y6
+            gradientEnd.X = X6
+            gradientEnd.Y = Y6
 
-            Dim mybrush As System.Drawing.Drawing2D.LinearGradientBrush = New System.Drawing.Drawing2D.LinearGradientBrush(gradientStart, bsbpS, MyColor, MyColor)
+            Dim mybrush As System.Drawing.Drawing2D.LinearGradientBrush = New System.Drawing.Drawing2D.LinearGradientBrush(gradientStart, gradientEnd, MyColor, MyColor)
 
             g.DrawString(MyText, MyFont, mybrush, New System.Drawing.PointF(X5, Y5))
             myPen.Width = 1
@@ -663,7 +663,7 @@ Partial Module MODgraphs
             Dim y3 As Double = y0 + (MyOffset + MyTick) * Math.Sin(THETA3)
 
             Dim gradientStart As New System.Drawing.PointF
-            Dim bsbpS As New System.Drawing.PointF
+            Dim gradientEnd As New System.Drawing.PointF
 
 
             Dim MyFontSize As Integer = 10
@@ -754,10 +754,10 @@ Partial Module MODgraphs
 
             gradientStart.X = X5
             gradientStart.Y = Y5
-            bsbpS.X = X6
-            bsbpS.Y = Y6
+            gradientEnd.X = X6
+            gradientEnd.Y = Y6
 
-            Dim mybrush As System.Drawing.Drawing2D.LinearGradientBrush = New System.Drawing.Drawing2D.LinearGradientBrush(gradientStart, bsbpS, MyColor, MyColor)
+            Dim mybrush As System.Drawing.Drawing2D.LinearGradientBrush = New System.Drawing.Drawing2D.LinearGradientBrush(gradientStart, gradientEnd, MyColor, MyColor)
 
             g.DrawString(MyText, MyFont1, mybrush, New System.Drawing.PointF(X5, Y5))
             myPen.Width = 1
