@@ -317,66 +317,66 @@ REDOLOOP3:
             Dim GradB As Double = 0
             Dim GradG As Double = 0
             Dim BXscr As Double = tempS
-            Dim Mystuff12 As Double = 0
+            Dim pSearch As Double = 0
             RA = 0
             PrsureSearch(i) = Math.Max(Press_maxX, Press_maxx2)
             Do While Ep_hi < 100
 
                 Dim musole As Integer = i
-                Mystuff12 = LeftWedgeActiveCFS(musole, myST, MyN, myW, tempS, Critical_3D_TEST, DS, tempUserCode, DR_Side, MyB, MySoils, MOD_DrawDeepEX2D.nWINDEX, TXT_Up, UserSoilCase1, UseCustomLineMode, SurfaceX, SurfaceY, False, y3DMIN, Y3DMAX, AutoCalc_SearchFor_YbyLimits, MyScratch, False, P3, InitialSurfaceWithSurcharges, InitialSurfaceWithSurcharges)
+                pSearch = LeftWedgeActiveCFS(musole, myST, MyN, myW, tempS, Critical_3D_TEST, DS, tempUserCode, DR_Side, MyB, MySoils, MOD_DrawDeepEX2D.nWINDEX, TXT_Up, UserSoilCase1, UseCustomLineMode, SurfaceX, SurfaceY, False, y3DMIN, Y3DMAX, AutoCalc_SearchFor_YbyLimits, MyScratch, False, P3, InitialSurfaceWithSurcharges, InitialSurfaceWithSurcharges)
 
                 ' In this side's loop, GradB holds the first probe and GradG the last rising
                 ' value, the reverse of the right side's names.
-                If Mystuff12 > GradG Then ''Max
+                If pSearch > GradG Then ''Max
                     If Ep_hi >= 1 Then
-                        Dim paramAR As Double = Math.Abs((Mystuff12 - GradG) / Mystuff12)
+                        Dim paramAR As Double = Math.Abs((pSearch - GradG) / pSearch)
                         If paramAR < ErrorRV Then
-                            PrsureSearch(i) = Mystuff12
+                            PrsureSearch(i) = pSearch
                             BXscr = tempS
                             Exit Do
                         Else
-                            PrsureSearch(i) = Math.Max(PrsureSearch(i), Mystuff12)
+                            PrsureSearch(i) = Math.Max(PrsureSearch(i), pSearch)
                             RA = 0
                         End If
                     Else
-                        GradB = Mystuff12
+                        GradB = pSearch
                     End If
-                    GradG = Mystuff12
+                    GradG = pSearch
                     BXscr = tempS
                 Else
                     RA += 1
                     ' Unlike the right side, ten non-rising probes always end this search, keeping
                     ' the larger of the first probe and the current one.
                     If RA >= 10 Then
-                        If GradB > Mystuff12 And GradB >= GradG Then
+                        If GradB > pSearch And GradB >= GradG Then
                             PrsureSearch(i) = GradB
                             BXscr = tempS
                             Exit Do
 
                         End If
-                        PrsureSearch(i) = Math.Max(GradB, Mystuff12)
+                        PrsureSearch(i) = Math.Max(GradB, pSearch)
                         Exit Do
                     End If
 
                 End If
 
-                Dim NewSx As Double = Mod_Math.CalculateQuadraticDerivative(maxX, Press_maxX, tempS, Mystuff12, maxx2, Press_maxx2)
+                Dim NewSx As Double = Mod_Math.CalculateQuadraticDerivative(maxX, Press_maxX, tempS, pSearch, maxx2, Press_maxx2)
                 Dim gradrelationw As Double = tempS + (NewSx) / 2
                 Zdelp = Math.Abs(gradrelationw - tempS)
                 If gradrelationw < gradeLex Or gradrelationw > gradeRex Then
                     PrsureSearch(i) = GradG
                     Exit Do
                 End If
-                GradG = Mystuff12
+                GradG = pSearch
 
                 If gradrelationw > tempS Then
                     maxX = tempS
-                    Press_maxX = Mystuff12
+                    Press_maxX = pSearch
                     maxx2 = Math.Min(gradeRex, gradrelationw + Zdelp / 2)
                     Press_maxx2 = LeftWedgeActiveCFS(musole, myST, MyN, myW, maxx2, Critical_3D_TEST, DS, tempUserCode, DR_Side, MyB, MySoils, MOD_DrawDeepEX2D.nWINDEX, TXT_Up, UserSoilCase1, UseCustomLineMode, SurfaceX, SurfaceY, False, y3DMIN, Y3DMAX, AutoCalc_SearchFor_YbyLimits, MyScratch, False, P3, InitialSurfaceWithSurcharges, InitialSurfaceWithSurcharges)
                 ElseIf gradrelationw < tempS Then
                     maxx2 = tempS
-                    Press_maxx2 = Mystuff12
+                    Press_maxx2 = pSearch
                     maxX = Math.Max(gradeLex, gradrelationw - Zdelp / 2)
                     Press_maxX = LeftWedgeActiveCFS(musole, myST, MyN, myW, maxX, Critical_3D_TEST, DS, tempUserCode, DR_Side, MyB, MySoils, MOD_DrawDeepEX2D.nWINDEX, TXT_Up, UserSoilCase1, UseCustomLineMode, SurfaceX, SurfaceY, False, y3DMIN, Y3DMAX, AutoCalc_SearchFor_YbyLimits, MyScratch, False, P3, InitialSurfaceWithSurcharges, InitialSurfaceWithSurcharges)
                 Else
