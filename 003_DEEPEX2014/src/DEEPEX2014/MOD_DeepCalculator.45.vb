@@ -150,7 +150,7 @@ Partial Module MOD_DeepCalculator
         Dim PFrot As Double = 0.0
         Dim PredictedSetPt As Double = 0.0
         Dim RotSF As Double = 0.0
-        Dim tst2 As Double = 0.0
+        Dim minToeFS As Double = 0.0
         Dim ZeroEmbedmentCase As Boolean = False
 
         For ii = 0 To topNd
@@ -295,34 +295,34 @@ Partial Module MOD_DeepCalculator
 
             End If
 
-            tst2 = ToeFs
+            minToeFS = ToeFs
             Dim tst3 As Double = FreeEarthEmbedment
 
             ' ToeFS is the least of the embedment factor and each enabled check. ReqToe is the
             ' largest of the free earth embedment and the lengths PF and PFrot returned by those
             ' checks. ToeFSpas and ToeFSrot are written only when their check is enabled.
             If MYST.Use_FS_PAS = True And MYST.Use_FS_ROT = True Then
-                tst2 = Math.Min(tst2, PredictedSetPt)
+                minToeFS = Math.Min(minToeFS, PredictedSetPt)
                 MYST.ToeFSpas = PredictedSetPt
                 tst3 = Math.Max(tst3, PF)
 
-                tst2 = Math.Min(tst2, RotSF)
+                minToeFS = Math.Min(minToeFS, RotSF)
                 MYST.ToeFSrot = RotSF
                 tst3 = Math.Max(tst3, PFrot)
 
             End If
             If MYST.Use_FS_PAS = True And MYST.Use_FS_ROT = False Then
-                tst2 = Math.Min(tst2, PredictedSetPt)
+                minToeFS = Math.Min(minToeFS, PredictedSetPt)
                 MYST.ToeFSpas = PredictedSetPt
                 tst3 = Math.Max(tst3, PF)
             End If
             If MYST.Use_FS_PAS = False And MYST.Use_FS_ROT = True Then
-                tst2 = Math.Min(tst2, RotSF)
+                minToeFS = Math.Min(minToeFS, RotSF)
                 MYST.ToeFSrot = RotSF
                 tst3 = Math.Max(tst3, PFrot)
             End If
 
-            MYST.ToeFS = Math.Round(tst2, 3)
+            MYST.ToeFS = Math.Round(minToeFS, 3)
             MYST.ReqToe = Math.Round(tst3, 2)
 
         Else
@@ -352,22 +352,22 @@ Partial Module MOD_DeepCalculator
             End If
 
             If MYST.Use_FS_PAS = True And MYST.Use_FS_ROT = True Then
-                tst2 = PredictedSetPt
+                minToeFS = PredictedSetPt
                 MYST.ToeFSpas = PredictedSetPt
-                tst2 = Math.Min(tst2, RotSF)
+                minToeFS = Math.Min(minToeFS, RotSF)
                 MYST.ToeFSrot = RotSF
             End If
             If MYST.Use_FS_PAS = True And MYST.Use_FS_ROT = False Then
-                tst2 = PredictedSetPt
+                minToeFS = PredictedSetPt
                 MYST.ToeFSpas = PredictedSetPt
             End If
             If MYST.Use_FS_PAS = False And MYST.Use_FS_ROT = True Then
-                tst2 = RotSF
+                minToeFS = RotSF
                 MYST.ToeFSrot = RotSF
             End If
 
 
-            MYST.ToeFS = Math.Round(tst2, 3)
+            MYST.ToeFS = Math.Round(minToeFS, 3)
             If OptRecordXML = True Then
                 Call MyXML.Add_SimpleEqual("FS", "embed.min", Math.Round(MYST.ToeFS, 3), " minimum available wall embedment safety factor.")
             End If
