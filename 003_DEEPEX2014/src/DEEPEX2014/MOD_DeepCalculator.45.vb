@@ -296,7 +296,7 @@ Partial Module MOD_DeepCalculator
             End If
 
             minToeFS = ToeFs
-            Dim tst3 As Double = FreeEarthEmbedment
+            Dim reqToeLength As Double = FreeEarthEmbedment
 
             ' ToeFS is the least of the embedment factor and each enabled check. ReqToe is the
             ' largest of the free earth embedment and the lengths PF and PFrot returned by those
@@ -304,26 +304,26 @@ Partial Module MOD_DeepCalculator
             If MYST.Use_FS_PAS = True And MYST.Use_FS_ROT = True Then
                 minToeFS = Math.Min(minToeFS, PredictedSetPt)
                 MYST.ToeFSpas = PredictedSetPt
-                tst3 = Math.Max(tst3, PF)
+                reqToeLength = Math.Max(reqToeLength, PF)
 
                 minToeFS = Math.Min(minToeFS, RotSF)
                 MYST.ToeFSrot = RotSF
-                tst3 = Math.Max(tst3, PFrot)
+                reqToeLength = Math.Max(reqToeLength, PFrot)
 
             End If
             If MYST.Use_FS_PAS = True And MYST.Use_FS_ROT = False Then
                 minToeFS = Math.Min(minToeFS, PredictedSetPt)
                 MYST.ToeFSpas = PredictedSetPt
-                tst3 = Math.Max(tst3, PF)
+                reqToeLength = Math.Max(reqToeLength, PF)
             End If
             If MYST.Use_FS_PAS = False And MYST.Use_FS_ROT = True Then
                 minToeFS = Math.Min(minToeFS, RotSF)
                 MYST.ToeFSrot = RotSF
-                tst3 = Math.Max(tst3, PFrot)
+                reqToeLength = Math.Max(reqToeLength, PFrot)
             End If
 
             MYST.ToeFS = Math.Round(minToeFS, 3)
-            MYST.ReqToe = Math.Round(tst3, 2)
+            MYST.ReqToe = Math.Round(reqToeLength, 2)
 
         Else
             'No zero moment point was found
