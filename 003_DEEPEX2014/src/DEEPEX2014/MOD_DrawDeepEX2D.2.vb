@@ -1031,9 +1031,9 @@ Partial Module MOD_DrawDeepEX2D
 
                             ' This is just below the plot: Zo + (Ymax - Ymin) * ScaleY + 10. For
                             ' example, 40 + 30 * 10 + 10 = 350.
-                            Dim bugcatch As Integer = Zo + (MyG.Ymax - MyG.Ymin) * MyG.ScaleY + 10
+                            Dim tableY As Integer = Zo + (MyG.Ymax - MyG.Ymin) * MyG.ScaleY + 10
 
-                            Draw_ClassicalAssumptions(g, MyN, DS.Staging(0).S(MyN), MyG, Xo - 20, bugcatch, Xo - 20, DS.Staging(0).Water, DS.ProjectInfo, DS, MyFONT)
+                            Draw_ClassicalAssumptions(g, MyN, DS.Staging(0).S(MyN), MyG, Xo - 20, tableY, Xo - 20, DS.Staging(0).Water, DS.ProjectInfo, DS, MyFONT)
 
 
                         End If
@@ -1054,14 +1054,14 @@ Partial Module MOD_DrawDeepEX2D
                     If ShowInfoOnSideB = False Then
                         If Show_AssumptionsInBottomB = False Then
                             ' This puts the table 80 px above the plot bottom, inside the drawing.
-                            Dim bugcatch As Integer = Zo + (MyG.Ymax - MyG.Ymin) * MyG.ScaleY - 80
+                            Dim tableY As Integer = Zo + (MyG.Ymax - MyG.Ymin) * MyG.ScaleY - 80
 
-                            Draw_SoilCode(g, MyN, DS.Staging(0).S(MyN), MyG, Xo, bugcatch, Xo + 40, False, MyFONT)
+                            Draw_SoilCode(g, MyN, DS.Staging(0).S(MyN), MyG, Xo, tableY, Xo + 40, False, MyFONT)
 
                         Else
                             'draw below
-                            Dim bugcatch As Integer = Zo + (MyG.Ymax - MyG.Ymin) * MyG.ScaleY + 40
-                            Draw_SoilCode(g, MyN, DS.Staging(0).S(MyN), MyG, Xo, bugcatch, Xo - 60, False, MyFONT)
+                            Dim tableY As Integer = Zo + (MyG.Ymax - MyG.Ymin) * MyG.ScaleY + 40
+                            Draw_SoilCode(g, MyN, DS.Staging(0).S(MyN), MyG, Xo, tableY, Xo - 60, False, MyFONT)
 
                         End If
                     Else
