@@ -2294,11 +2294,11 @@ Public Module MOD_Anchors3D
 			Dim myThetaBL As Double = BL3.AngleFromX(0)
 			Dim Mynodes = Me.GetStartEndNodes(DS, NN, 0, WS, WP, True, P3)
 			Dim TH1 As Double = FindAnglefromX(Mynodes(2), Mynodes(0))
-			Dim DThetaDeg As Double = myThetaBL + RAD(90) - TH1
+			Dim DThetaRad As Double = myThetaBL + RAD(90) - TH1
 			' Converts the load taken perpendicular to the line into axial anchor force. Example:
 			' 100 with angleZ 30 degrees and a perpendicular plan direction gives 100 / 0.866 =
 			' 115.5. Near-vertical anchors make the divisor approach zero.
-			FM_SPLIT *= 1.0# / Math.Abs(Math.Cos(myThetaAnchor) * Math.Cos(DThetaDeg))
+			FM_SPLIT *= 1.0# / Math.Abs(Math.Cos(myThetaAnchor) * Math.Cos(DThetaRad))
 			Return FM_SPLIT
 		End Function
 		''' <summary>
