@@ -494,12 +494,12 @@ Partial Module MOD_3D_ProjectDraw
             Dim xdir As Integer '=1 for left to right, =-1 for right to left
             Dim ydir As Integer '=1 for bottom to top, =-1 for top to bottom
             Dim Xmin, Ymin As Double
-            Dim YcoordOfSupp As Double
+            Dim supportX As Double
             ' Ycoord is the y coordinate of the strut
-            YcoordOfSupp = MySP.X
+            supportX = MySP.X
             If THETArad <> Math.PI Or THETArad <> 0 Then
                 ' this should be the case for the other designs, so we arent using MySP.X
-                YcoordOfSupp = Xcoord
+                supportX = Xcoord
             End If
 
             ' set the x dir if reverse or not
@@ -521,7 +521,7 @@ Partial Module MOD_3D_ProjectDraw
 
             PenSup.Width = 1.0!
             Rx = CInt(Xo +
-                                      ((YcoordOfSupp - Xmin) * xdir *
+                                      ((supportX - Xmin) * xdir *
                                        ScaleX))
 
             Rh = CInt(Yo +
@@ -602,14 +602,14 @@ Partial Module MOD_3D_ProjectDraw
             Dim xdir As Integer '=1 for left to right, =-1 for right to left
             Dim ydir As Integer '=1 for bottom to top, =-1 for top to bottom
             Dim Xmin, Ymin As Double
-            Dim YcoordOfSupp As Double
+            Dim supportX As Double
 
             ' Ycoord is the y coordinate of the strut
 
-            YcoordOfSupp = MySP.X
+            supportX = MySP.X
             If THETArad <> Math.PI Or THETArad <> 0 Then
                 ' this should be the case for the other designs, so we arent using MySP.X
-                YcoordOfSupp = Xcoord
+                supportX = Xcoord
             End If
             ' set the x dir if reverse or not
             If MyG.ReverseX = False Then
@@ -633,7 +633,7 @@ Partial Module MOD_3D_ProjectDraw
 
             PenSup.Width = 1.0!
             Rx = CInt(Xo +
-                                      ((YcoordOfSupp - Xmin) * xdir *
+                                      ((supportX - Xmin) * xdir *
                                        ScaleX))
 
             Rh = CInt(Yo +
