@@ -1524,8 +1524,8 @@ L99:
         ''' are exactly 0.
         ''' </summary>
         Public Function LoadIsNotZero(ByRef L As PointLoading, ByRef M As Double, ByRef N As Double) As Boolean
-            M = CDbl(Math.Sqrt((L.Mxx ^ 2 + L.Myy ^ 2)))
-            N = CDbl(L.N)
+            M = Math.Sqrt((L.Mxx ^ 2 + L.Myy ^ 2))
+            N = L.N
             If M <> 0 Or N <> 0 Then Return True
             Return False
         End Function
