@@ -497,22 +497,22 @@ Partial Module MOD_DesignSections
         'this sub passes the original properties to the others.
 
         If W1.Diaphragm.GetUpperBound(0) > 0 Then
-            Dim tugboat As Integer
-            For tugboat = 1 To W1.Diaphragm.GetUpperBound(0)
+            Dim iDiaphragm As Integer
+            For iDiaphragm = 1 To W1.Diaphragm.GetUpperBound(0)
                 'only give the grouted blocks the spiral twin to start with...
-                W1.Diaphragm(tugboat).Bf = W1.Diaphragm(0).Bf
-                W1.Diaphragm(tugboat).H = W1.Diaphragm(0).H
-                W1.Diaphragm(tugboat).A = W1.Diaphragm(0).A
-                W1.Diaphragm(tugboat).Tw = W1.Diaphragm(0).Tw
-                W1.Diaphragm(tugboat).Ixx = W1.Diaphragm(0).Ixx
-                W1.Diaphragm(tugboat).Iyy = W1.Diaphragm(0).Iyy
-                W1.Diaphragm(tugboat).Type = W1.Diaphragm(0).Type
-                W1.Diaphragm(tugboat).TreatAsSlab = W1.Diaphragm(0).TreatAsSlab
-                W1.Diaphragm(tugboat).IsSpiral = W1.Diaphragm(0).IsSpiral
-                W1.Diaphragm(tugboat).Type = W1.Diaphragm(0).Type
-                W1.Diaphragm(tugboat).GFRPmatIndex = W1.Diaphragm(0).GFRPmatIndex
-                W1.Diaphragm(tugboat).UseGFRP = W1.Diaphragm(0).UseGFRP
-            Next tugboat
+                W1.Diaphragm(iDiaphragm).Bf = W1.Diaphragm(0).Bf
+                W1.Diaphragm(iDiaphragm).H = W1.Diaphragm(0).H
+                W1.Diaphragm(iDiaphragm).A = W1.Diaphragm(0).A
+                W1.Diaphragm(iDiaphragm).Tw = W1.Diaphragm(0).Tw
+                W1.Diaphragm(iDiaphragm).Ixx = W1.Diaphragm(0).Ixx
+                W1.Diaphragm(iDiaphragm).Iyy = W1.Diaphragm(0).Iyy
+                W1.Diaphragm(iDiaphragm).Type = W1.Diaphragm(0).Type
+                W1.Diaphragm(iDiaphragm).TreatAsSlab = W1.Diaphragm(0).TreatAsSlab
+                W1.Diaphragm(iDiaphragm).IsSpiral = W1.Diaphragm(0).IsSpiral
+                W1.Diaphragm(iDiaphragm).Type = W1.Diaphragm(0).Type
+                W1.Diaphragm(iDiaphragm).GFRPmatIndex = W1.Diaphragm(0).GFRPmatIndex
+                W1.Diaphragm(iDiaphragm).UseGFRP = W1.Diaphragm(0).UseGFRP
+            Next iDiaphragm
         End If
 
     End Sub
