@@ -223,7 +223,7 @@ maxindexfound:
 
                             Dim LastStrutIndex1 As Integer = P3.WaleSegments.Count - 1
                             Dim UseHYDwale As Boolean = False
-                            Dim PharmakaNew As Integer = 0
+                            Dim iHYDwale As Integer = 0
                             Dim CorrectIndex As Integer = LastStrutIndex1 + 1
                             Dim ForFreeStanding As Integer = 0
                             Dim SectionforStrutName As String = ""
@@ -238,7 +238,7 @@ maxindexfound:
                                 SectionforStrutName = Chr(65 + iSup) + "_L"
                                 ' S times 0.33 is passed along with S itself; for example, S = 6
                                 ' gives 1.98.
-                                Gen3D_FullShapeWalesAndSupportsNew(P3.NODES, P3.NODES_VAR, P3.WallPerimeters(iWP), P3.WaleSegments, LastStrutIndex1, strutStaggerColumn, P3.Struts3D, P3.Anchors3D, .Supports(Sptorns(iSup)).Type, ForFreeStanding, KATWIndex + ForFreeStanding, .Supports(Sptorns(iSup)).Z, Sptorns(iSup), iWP, .Supports(Sptorns(iSup)).S * spacemuliplier, .Supports(Sptorns(iSup)).S, .Supports(Sptorns(iSup)).IsActive, SectionforStrutName, .Supports(Sptorns(iSup)).Lfree, .Supports(Sptorns(iSup)).Lfix, angleToUse, CorrectIndex, DSection, .Supports(Sptorns(iSup)).StrutSectionType, UseHYDwale, PharmakaNew, P3, False, str1index, str2index)
+                                Gen3D_FullShapeWalesAndSupportsNew(P3.NODES, P3.NODES_VAR, P3.WallPerimeters(iWP), P3.WaleSegments, LastStrutIndex1, strutStaggerColumn, P3.Struts3D, P3.Anchors3D, .Supports(Sptorns(iSup)).Type, ForFreeStanding, KATWIndex + ForFreeStanding, .Supports(Sptorns(iSup)).Z, Sptorns(iSup), iWP, .Supports(Sptorns(iSup)).S * spacemuliplier, .Supports(Sptorns(iSup)).S, .Supports(Sptorns(iSup)).IsActive, SectionforStrutName, .Supports(Sptorns(iSup)).Lfree, .Supports(Sptorns(iSup)).Lfix, angleToUse, CorrectIndex, DSection, .Supports(Sptorns(iSup)).StrutSectionType, UseHYDwale, iHYDwale, P3, False, str1index, str2index)
                             Next
                         End With
 
@@ -276,7 +276,7 @@ maxindexfound:
 
                             Dim LastStrutIndex1 As Integer = P3.WaleSegments.Count - 1
                             Dim UseHYDwale As Boolean = False
-                            Dim PharmakaNew As Integer = 0
+                            Dim iHYDwale As Integer = 0
                             Dim CorrectIndex As Integer = LastStrutIndex1 + 1
                             Dim ForFreeStanding As Integer = 0
                             Dim SectionforStrutName As String = ""
@@ -289,7 +289,7 @@ maxindexfound:
                                 Dim KATWIndex As Integer = .Supports(Sptorns(iSup)).IsActive.GetUpperBound(0)
                                 angleToUse = .Supports(Sptorns(iSup)).Angle
                                 SectionforStrutName = Chr(65 + iSup) + "_R"
-                                Gen3D_FullShapeWalesAndSupportsNew(P3.NODES, P3.NODES_VAR, P3.WallPerimeters(iWP), P3.WaleSegments, LastStrutIndex1, strutStaggerColumn, P3.Struts3D, P3.Anchors3D, .Supports(Sptorns(iSup)).Type, ForFreeStanding, KATWIndex + ForFreeStanding, .Supports(Sptorns(iSup)).Z, Sptorns(iSup), iWP, .Supports(Sptorns(iSup)).S * spacemuliplier, .Supports(Sptorns(iSup)).S, .Supports(Sptorns(iSup)).IsActive, SectionforStrutName, .Supports(Sptorns(iSup)).Lfree, .Supports(Sptorns(iSup)).Lfix, angleToUse, CorrectIndex, DSection, .Supports(Sptorns(iSup)).StrutSectionType, UseHYDwale, PharmakaNew, P3, False, str3index, str4index)
+                                Gen3D_FullShapeWalesAndSupportsNew(P3.NODES, P3.NODES_VAR, P3.WallPerimeters(iWP), P3.WaleSegments, LastStrutIndex1, strutStaggerColumn, P3.Struts3D, P3.Anchors3D, .Supports(Sptorns(iSup)).Type, ForFreeStanding, KATWIndex + ForFreeStanding, .Supports(Sptorns(iSup)).Z, Sptorns(iSup), iWP, .Supports(Sptorns(iSup)).S * spacemuliplier, .Supports(Sptorns(iSup)).S, .Supports(Sptorns(iSup)).IsActive, SectionforStrutName, .Supports(Sptorns(iSup)).Lfree, .Supports(Sptorns(iSup)).Lfix, angleToUse, CorrectIndex, DSection, .Supports(Sptorns(iSup)).StrutSectionType, UseHYDwale, iHYDwale, P3, False, str3index, str4index)
                             Next
                         End With
 
