@@ -219,7 +219,7 @@ maxindexfound:
                         Dim DSection As MOD_DesignSectionClass.DesignSection = P3.DesignSections(FirstDsIndex)
                         With DSection
 
-                            Dim Sptorns As New List(Of Integer)
+                            Dim supportIndices As New List(Of Integer)
 
                             Dim LastStrutIndex1 As Integer = P3.WaleSegments.Count - 1
                             Dim UseHYDwale As Boolean = False
@@ -230,15 +230,15 @@ maxindexfound:
                             Dim angleToUse As Double = 0.0
                             Dim spacemuliplier As Double = 0.33
                             For iSup = 0 To .Supports.Count - 1
-                                Sptorns.Add(iSup)
+                                supportIndices.Add(iSup)
                                 ' KATWIndex is the last index of this support's IsActive array.
-                                Dim KATWIndex As Integer = .Supports(Sptorns(iSup)).IsActive.GetUpperBound(0)
-                                angleToUse = .Supports(Sptorns(iSup)).Angle
+                                Dim KATWIndex As Integer = .Supports(supportIndices(iSup)).IsActive.GetUpperBound(0)
+                                angleToUse = .Supports(supportIndices(iSup)).Angle
                                 ' Names run "A_L", "B_L" and so on by support index.
                                 SectionforStrutName = Chr(65 + iSup) + "_L"
                                 ' S times 0.33 is passed along with S itself; for example, S = 6
                                 ' gives 1.98.
-                                Gen3D_FullShapeWalesAndSupportsNew(P3.NODES, P3.NODES_VAR, P3.WallPerimeters(iWP), P3.WaleSegments, LastStrutIndex1, strutStaggerColumn, P3.Struts3D, P3.Anchors3D, .Supports(Sptorns(iSup)).Type, ForFreeStanding, KATWIndex + ForFreeStanding, .Supports(Sptorns(iSup)).Z, Sptorns(iSup), iWP, .Supports(Sptorns(iSup)).S * spacemuliplier, .Supports(Sptorns(iSup)).S, .Supports(Sptorns(iSup)).IsActive, SectionforStrutName, .Supports(Sptorns(iSup)).Lfree, .Supports(Sptorns(iSup)).Lfix, angleToUse, CorrectIndex, DSection, .Supports(Sptorns(iSup)).StrutSectionType, UseHYDwale, iHYDwale, P3, False, str1index, str2index)
+                                Gen3D_FullShapeWalesAndSupportsNew(P3.NODES, P3.NODES_VAR, P3.WallPerimeters(iWP), P3.WaleSegments, LastStrutIndex1, strutStaggerColumn, P3.Struts3D, P3.Anchors3D, .Supports(supportIndices(iSup)).Type, ForFreeStanding, KATWIndex + ForFreeStanding, .Supports(supportIndices(iSup)).Z, supportIndices(iSup), iWP, .Supports(supportIndices(iSup)).S * spacemuliplier, .Supports(supportIndices(iSup)).S, .Supports(supportIndices(iSup)).IsActive, SectionforStrutName, .Supports(supportIndices(iSup)).Lfree, .Supports(supportIndices(iSup)).Lfix, angleToUse, CorrectIndex, DSection, .Supports(supportIndices(iSup)).StrutSectionType, UseHYDwale, iHYDwale, P3, False, str1index, str2index)
                             Next
                         End With
 
@@ -272,7 +272,7 @@ maxindexfound:
                         Dim strutStaggerColumn = 0
                         Dim DSection As MOD_DesignSectionClass.DesignSection = P3.DesignSections(FirstDsIndex)
                         With DSection
-                            Dim Sptorns As New List(Of Integer)
+                            Dim supportIndices As New List(Of Integer)
 
                             Dim LastStrutIndex1 As Integer = P3.WaleSegments.Count - 1
                             Dim UseHYDwale As Boolean = False
@@ -285,11 +285,11 @@ maxindexfound:
                             ' This uses the same design section and supports as the left cut; only
                             ' the "_R" suffix differs.
                             For iSup = 0 To .Supports.Count - 1
-                                Sptorns.Add(iSup)
-                                Dim KATWIndex As Integer = .Supports(Sptorns(iSup)).IsActive.GetUpperBound(0)
-                                angleToUse = .Supports(Sptorns(iSup)).Angle
+                                supportIndices.Add(iSup)
+                                Dim KATWIndex As Integer = .Supports(supportIndices(iSup)).IsActive.GetUpperBound(0)
+                                angleToUse = .Supports(supportIndices(iSup)).Angle
                                 SectionforStrutName = Chr(65 + iSup) + "_R"
-                                Gen3D_FullShapeWalesAndSupportsNew(P3.NODES, P3.NODES_VAR, P3.WallPerimeters(iWP), P3.WaleSegments, LastStrutIndex1, strutStaggerColumn, P3.Struts3D, P3.Anchors3D, .Supports(Sptorns(iSup)).Type, ForFreeStanding, KATWIndex + ForFreeStanding, .Supports(Sptorns(iSup)).Z, Sptorns(iSup), iWP, .Supports(Sptorns(iSup)).S * spacemuliplier, .Supports(Sptorns(iSup)).S, .Supports(Sptorns(iSup)).IsActive, SectionforStrutName, .Supports(Sptorns(iSup)).Lfree, .Supports(Sptorns(iSup)).Lfix, angleToUse, CorrectIndex, DSection, .Supports(Sptorns(iSup)).StrutSectionType, UseHYDwale, iHYDwale, P3, False, str3index, str4index)
+                                Gen3D_FullShapeWalesAndSupportsNew(P3.NODES, P3.NODES_VAR, P3.WallPerimeters(iWP), P3.WaleSegments, LastStrutIndex1, strutStaggerColumn, P3.Struts3D, P3.Anchors3D, .Supports(supportIndices(iSup)).Type, ForFreeStanding, KATWIndex + ForFreeStanding, .Supports(supportIndices(iSup)).Z, supportIndices(iSup), iWP, .Supports(supportIndices(iSup)).S * spacemuliplier, .Supports(supportIndices(iSup)).S, .Supports(supportIndices(iSup)).IsActive, SectionforStrutName, .Supports(supportIndices(iSup)).Lfree, .Supports(supportIndices(iSup)).Lfix, angleToUse, CorrectIndex, DSection, .Supports(supportIndices(iSup)).StrutSectionType, UseHYDwale, iHYDwale, P3, False, str3index, str4index)
                             Next
                         End With
 
