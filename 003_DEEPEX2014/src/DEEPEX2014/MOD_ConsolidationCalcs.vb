@@ -81,9 +81,7 @@ Module MOD_ConsolidationCalcs
         End Function
 
         Shared Function VoidRatio(ByRef Gs As Double, ByRef wc As Double, ByRef SaturR As Double) As Double
-            Dim ans As Double
-            ans = wc * Gs / SaturR
-            Return ans
+            Return wc * Gs / SaturR
         End Function
         Shared Function DryDensity(ByRef wc As Double, ByRef gs As Double, ByRef e As Double, ByRef gamma_w As Double) As Double
             Dim r As Double
