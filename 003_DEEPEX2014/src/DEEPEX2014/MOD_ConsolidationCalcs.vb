@@ -88,9 +88,7 @@ Module MOD_ConsolidationCalcs
             ' When e = wc * gs, r is 0 and the result reduces to gs * gamma_w / (1 + e); e.g. 2.7
             ' * 62.4 / 1.81 ≈ 93.1.
             r = (e - wc * gs) / (1 + e)
-            Dim ans As Double
-            ans = gs * (1 - r) * gamma_w / (1 + wc * gs)
-            Return ans
+            Return gs * (1 - r) * gamma_w / (1 + wc * gs)
         End Function
 
         Shared Function WaterContent(ByRef c As ConsolidationRawData, ByVal ReturnPercent As Boolean) As Object
