@@ -116,10 +116,8 @@ Partial Module MOD_3D_Project
             Dim OutElevation As Double
             If MyTri IsNot Nothing Then
                 If MyTri.Count > 0 Then
-                    Dim Z1 As Double
                     ' The first triangle found is the one interpolated.
-                    Z1 = nDTM.InterpolatePointElevationInTriangle(myx, MyY, MyTri(0).id)
-                    Return Z1
+                    Return nDTM.InterpolatePointElevationInTriangle(myx, MyY, MyTri(0).id)
                 Else
                     ' When the triangle search finds nothing, the elevation of the nearest DTM
                     ' vertex is used, if one exists.
