@@ -327,14 +327,12 @@ Start:
         Public Shared Sub ReadArrayXML(ByRef Wn As Xml.XmlNodeList, ByRef D() As DesignSection)
 
             Dim childnode As Xml.XmlNode
-            Dim tmvar As String
 
             D = Nothing
             Dim SecCount As Integer = -1
 
             For Each childnode In Wn
-                tmvar = childnode.LocalName
-                Select Case tmvar
+                Select Case childnode.LocalName
                     Case Is = "Number"
                         Dim NumberOfItems As Integer = CInt(childnode.InnerText)
                         If NumberOfItems < 0 Then
