@@ -142,7 +142,7 @@ Partial Module MOD_DeepCalculator
         'undrained analysis is LONGTERM =3
         Dim ISUndrained As Boolean
         ' ISUndrained and IsUndrainedTotal are both set only for UndrainedAnalysis = 3.
-        If MYST.UndrainedAnalysis = 3 Then ISUndrained = True
+        If MYST.UndrainedAnalysis = UndrainedAnalysisCode.Undrained Then ISUndrained = True
 
         MYST.ToeFS_CALC_TYPE = 0
 
@@ -175,7 +175,7 @@ Partial Module MOD_DeepCalculator
         'Place the total pressures and water pressures
         Dim isNetWaterMEthod As Boolean
         Dim IsUndrainedTotal As Boolean
-        If MYST.UndrainedAnalysis = 3 Then IsUndrainedTotal = True
+        If MYST.UndrainedAnalysis = UndrainedAnalysisCode.Undrained Then IsUndrainedTotal = True
         isNetWaterMEthod = UseNetWaterMethod(MYST, TempUserCode.S(0))
         Dim WaveFactor As Double = 1
         Dim WaterFlowFactor As Double = 1
