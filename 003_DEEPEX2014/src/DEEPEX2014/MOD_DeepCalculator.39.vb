@@ -384,10 +384,10 @@ Partial Module MOD_DeepCalculator
                         If TempS.SoilType = 1 Then 'SOIL IS A CLAY
                             ' UndrainedAnalysis 1 clears every clay node and 2 clears only clays
                             ' flagged IsUndrained; any other value leaves clays as they are.
-                            If ST.UndrainedAnalysis = 1 Then ' IGNORES UNDRAINED CLAYS 
+                            If ST.UndrainedAnalysis = UndrainedAnalysisCode.UndrainedAll Then ' IGNORES UNDRAINED CLAYS 
                                 MyW.SpRI(i).R(MyN) = 0
                                 MyW.SpRJ(i).R(MyN) = 0
-                            ElseIf (TempS.IsUndrained And ST.UndrainedAnalysis = 2) Then 'IGNORES WEAK UNDRAINED CLAYS MODIFIED THE VALUES ONLY FOR WEAK CLAYS
+                            ElseIf (TempS.IsUndrained And ST.UndrainedAnalysis = UndrainedAnalysisCode.Soil) Then 'IGNORES WEAK UNDRAINED CLAYS MODIFIED THE VALUES ONLY FOR WEAK CLAYS
                                 MyW.SpRI(i).R(MyN) = 0
                                 MyW.SpRJ(i).R(MyN) = 0
                             End If
@@ -408,10 +408,10 @@ Partial Module MOD_DeepCalculator
 
                         TempS = SoilAt_XYZ(MyN, MyW.RES.x, MyW.RES.EL(i), ST, tempMB1, Winst, MySoils, tempUserCode, False, DS, False, False, False, P3.Slabs, P3, 0)
                         If TempS.SoilType = 1 Then 'SOIL IS A CLAY
-                            If ST.UndrainedAnalysis = 1 Then ' IGNORES UNDRAINED CLAYS 
+                            If ST.UndrainedAnalysis = UndrainedAnalysisCode.UndrainedAll Then ' IGNORES UNDRAINED CLAYS 
                                 MyW.SpLI(i).R(MyN) = 0
                                 MyW.SpLJ(i).R(MyN) = 0
-                            ElseIf (TempS.IsUndrained And ST.UndrainedAnalysis = 2) Then 'ONLY MODIFIES PROPERTIES FOR WEAK CLAYS THAT ARE SPECIFIED AS WEAK NOT THE WEAK STRESSES
+                            ElseIf (TempS.IsUndrained And ST.UndrainedAnalysis = UndrainedAnalysisCode.Soil) Then 'ONLY MODIFIES PROPERTIES FOR WEAK CLAYS THAT ARE SPECIFIED AS WEAK NOT THE WEAK STRESSES
                                 MyW.SpLI(i).R(MyN) = 0
                                 MyW.SpLJ(i).R(MyN) = 0
                             End If
