@@ -72,7 +72,7 @@ Partial Module MOD_DeepCalculator
             sSym(4) = "))"
             sExp(4) = "0.5"
 
-            If SPR.SoilType(MyN) = 1 And ST.UndrainedAnalysis = 3 Then
+            If SPR.SoilType(MyN) = 1 And ST.UndrainedAnalysis = UndrainedAnalysisCode.Undrained Then
                 sSub(1) = "v.tot"
                 sSym(2) = "+ 2 Su (K"
             End If
@@ -146,7 +146,7 @@ Partial Module MOD_DeepCalculator
             sSym(3) = " (1+ " & GREEK_ALPHA : sSub(3) = "KpC"
             sSym(4) = "))"
             sExp(4) = "0.5"
-            If SPR.SoilType(MyN) = 1 And ST.UndrainedAnalysis = 3 Then
+            If SPR.SoilType(MyN) = 1 And ST.UndrainedAnalysis = UndrainedAnalysisCode.Undrained Then
                 sSub(1) = "v.tot"
                 sSym(2) = "- 2 Su (K"
             End If
