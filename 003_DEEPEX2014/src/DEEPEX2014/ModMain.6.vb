@@ -540,7 +540,7 @@ L0:
 
             ' In mode 3 FR holds the undrained angle FRu, so it takes the Su factor rather than
             ' the friction factor.
-            If MySoils(MyB.MyLayers(L).LayerIndx).SoilType = 1 And DS.Staging(0).S(MyN).UndrainedAnalysis = 3 Then LF_Nails = LF_Su
+            If MySoils(MyB.MyLayers(L).LayerIndx).SoilType = 1 And DS.Staging(0).S(MyN).UndrainedAnalysis = UndrainedAnalysisCode.Undrained Then LF_Nails = LF_Su
             ' Factors divide the tangent, not the angle. For example, FR 30° with factor 1.25
             ' gives tan 30° = 0.577, 0.577 / 1.25 = 0.462, and atan(0.462) = 24.8°.
             MySL.FR = Atan(Tan(MySL.FR * PI / 180.0) / LF_Nails) * 180.0 / PI
@@ -600,7 +600,7 @@ L0:
                     MySL.FRpeak = Atan(Tan(MySL.FR * PI / 180.0) / LF_Nails) * 180.0 / PI
                 End If
 
-                If MySoils(MyB.MyLayers(L).LayerIndx).SoilType = 1 And DS.Staging(0).S(MyN).UndrainedAnalysis = 3 Then LF_Nails = LF_Su
+                If MySoils(MyB.MyLayers(L).LayerIndx).SoilType = 1 And DS.Staging(0).S(MyN).UndrainedAnalysis = UndrainedAnalysisCode.Undrained Then LF_Nails = LF_Su
                 MySL.FR = Atan(Tan(MySL.FR * PI / 180.0) / LF_Nails) * 180.0 / PI
                 MySL.c = MySL.c / LF_FR
 
@@ -730,7 +730,7 @@ L0:
 
             End If
 
-            If MySoils(MyB.MyLayers(L).LayerIndx).SoilType = 1 And MyST.UndrainedAnalysis = 3 Then LF_Nails = LF_Su
+            If MySoils(MyB.MyLayers(L).LayerIndx).SoilType = 1 And MyST.UndrainedAnalysis = UndrainedAnalysisCode.Undrained Then LF_Nails = LF_Su
             MySL.FR = Atan(Tan(MySL.FR * PI / 180.0) / LF_Nails) * 180.0 / PI
             MySL.c = MySL.c / LF_FR
 
@@ -772,7 +772,7 @@ L0:
 
                 End If
 
-                If MySoils(MyB.MyLayers(L).LayerIndx).SoilType = 1 And MyST.UndrainedAnalysis = 3 Then LF_Nails = LF_Su
+                If MySoils(MyB.MyLayers(L).LayerIndx).SoilType = 1 And MyST.UndrainedAnalysis = UndrainedAnalysisCode.Undrained Then LF_Nails = LF_Su
                 MySL.FR = Atan(Tan(MySL.FR * PI / 180.0) / LF_Nails) * 180.0 / PI
                 MySL.c = MySL.c / LF_FR
 
