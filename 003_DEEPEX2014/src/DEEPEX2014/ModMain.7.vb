@@ -136,7 +136,7 @@ Partial Module ModMain
         End If
         ' In mode 3 the friction angle was taken from FRu, so it is reduced with the Su factor
         ' instead of the friction factor.
-        If (MySoil.SoilType = 1 And DS.Staging(0).S(MyN).UndrainedAnalysis = 3) Then Fr_Code = Su_Code
+        If (MySoil.SoilType = 1 And DS.Staging(0).S(MyN).UndrainedAnalysis = UndrainedAnalysisCode.Undrained) Then Fr_Code = Su_Code
         ReturnVal.FR = Math.Atan(Math.Tan(ReturnVal.FR * Math.PI / 180) / Fr_Code) * 180 / Math.PI
         ' Cohesion is divided by the factor picked for the undrained mode. For example, c = 50
         ' with a factor of 1.4 gives 35.7.
@@ -192,7 +192,7 @@ Partial Module ModMain
                 ReturnVal.FRcv = Math.Atan(Math.Tan(ReturnVal.FR * Math.PI / 180) / Fr_Code) * 180 / Math.PI
                 ReturnVal.FRpeak = Math.Atan(Math.Tan(ReturnVal.FR * Math.PI / 180) / Fr_Code) * 180 / Math.PI
             End If
-            If (MySoil.SoilType = 1 And DS.Staging(0).S(MyN).UndrainedAnalysis = 3) Then Fr_Code = Su_Code
+            If (MySoil.SoilType = 1 And DS.Staging(0).S(MyN).UndrainedAnalysis = UndrainedAnalysisCode.Undrained) Then Fr_Code = Su_Code
             ReturnVal.FR = Math.Atan(Math.Tan(ReturnVal.FR * Math.PI / 180) / Fr_Code) * 180 / Math.PI
             ReturnVal.c = ReturnVal.c / Coh_Code
         End If
@@ -266,7 +266,7 @@ Partial Module ModMain
             MyVAL.FRcv = Math.Atan(Math.Tan(MyVAL.FR * Math.PI / 180) / Fr_Code) * 180 / Math.PI
             MyVAL.FRpeak = Math.Atan(Math.Tan(MyVAL.FR * Math.PI / 180) / Fr_Code) * 180 / Math.PI
         End If
-        If (MyVAL.SoilType = 1 And MyST.UndrainedAnalysis = 3) Then Fr_Code = Su_Code
+        If (MyVAL.SoilType = 1 And MyST.UndrainedAnalysis = UndrainedAnalysisCode.Undrained) Then Fr_Code = Su_Code
         MyVAL.FR = Math.Atan(Math.Tan(MyVAL.FR * Math.PI / 180) / Fr_Code) * 180 / Math.PI
         MyVAL.c = MyVAL.c / Coh_Code
         ' Skips the user-defined path so the factors are not applied twice.
@@ -307,7 +307,7 @@ Partial Module ModMain
                 MyVAL.FRcv = Math.Atan(Math.Tan(MyVAL.FR * Math.PI / 180) / Fr_Code) * 180 / Math.PI
                 MyVAL.FRpeak = Math.Atan(Math.Tan(MyVAL.FR * Math.PI / 180) / Fr_Code) * 180 / Math.PI
             End If
-            If (MyVAL.SoilType = 1 And MyST.UndrainedAnalysis = 3) Then Fr_Code = Su_Code
+            If (MyVAL.SoilType = 1 And MyST.UndrainedAnalysis = UndrainedAnalysisCode.Undrained) Then Fr_Code = Su_Code
             MyVAL.FR = Math.Atan(Math.Tan(MyVAL.FR * Math.PI / 180) / Fr_Code) * 180 / Math.PI
             MyVAL.c = MyVAL.c / Coh_Code
         End If
