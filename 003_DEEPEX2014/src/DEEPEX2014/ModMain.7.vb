@@ -359,7 +359,7 @@ Partial Module ModMain
         Dim Temp_Su_Code As Double
         Dim Temp_C_Code As Double
         Dim Temp_Coh_Code As Double
-        If (MyST.UndrainedAnalysis = 0) Then Return ReturnVAL
+        If (MyST.UndrainedAnalysis = UndrainedAnalysisCode.Drained) Then Return ReturnVAL
         Layer = 1
         For i As Integer = 1 To MyB.Nlayers
             If (Z < MyB.MyLayers(i).EL) Then Layer = i
