@@ -378,7 +378,7 @@ SkipJump:
         Dim ci As Boolean
         ' ci is True only for UndrainedAnalysis = 3, which sends Place_TotalPres down its total
         ' stress branch.
-        If MYST.UndrainedAnalysis = 3 Then
+        If MYST.UndrainedAnalysis = UndrainedAnalysisCode.Undrained Then
             ci = True
         End If
 
