@@ -25,7 +25,7 @@ Partial Module MOD_DeepCalculator
         ' Only UndrainedAnalysis = 3 selects the total-clay placement. Every other value adds pore
         ' pressure to every active spring.
         Dim POINT_TOTAL_CLAY As Boolean
-        If ST.UndrainedAnalysis = 3 Then
+        If ST.UndrainedAnalysis = UndrainedAnalysisCode.Undrained Then
             POINT_TOTAL_CLAY = True
         End If
         Dim MyI As Integer
