@@ -478,7 +478,7 @@ Partial Module MOD_DeepCalculator
 
             Dim UseUndrainedLoadBasedOnSuStress As Boolean
             ' Only mode 3 switches undrained loads to the Su stress basis.
-            If MyST.UndrainedAnalysis = 3 Then
+            If MyST.UndrainedAnalysis = UndrainedAnalysisCode.Undrained Then
                 UseUndrainedLoadBasedOnSuStress = True
             End If
             Dim UseNetWaterMethodB As Boolean = UseNetWaterMethod(MyST, tempUserCode.S(0))
