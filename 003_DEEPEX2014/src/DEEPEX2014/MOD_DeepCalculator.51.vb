@@ -53,7 +53,7 @@ Partial Module MOD_DeepCalculator
         Dim MyFEMU As Boolean
         Dim NEWFIXITY As Boolean
         NETLOGICMODE = UseNetWaterMethod(MyST, TempUserCode.S(SoilCase1))
-        If MyST.UndrainedAnalysis = 3 Then MyUndrained_ = True
+        If MyST.UndrainedAnalysis = UndrainedAnalysisCode.Undrained Then MyUndrained_ = True
         MyST.ToeFSpas = 1000.0
         MyST.ToeFSrot = 1000.0
         MyST.ToeFSembed = 1000.0
@@ -210,7 +210,7 @@ reindex2:
         Place_LineLoadQ(MyN, QL, MyW, MyST, MyGWT, MyB, TOPEL, DR_Side, Windex, DS, TempUserCode, SoilCase1, UseStandardFactorB, StandardFactor, EchoString, MySpaceS)
         Array_TransferSingleRowToDoubleArray(QL, MyW.QL, MyN)
         'set fixity flag and establish base stiffness matrix
-        If MyST.UndrainedAnalysis = 3 Then MyFEMU = True
+        If MyST.UndrainedAnalysis = UndrainedAnalysisCode.Undrained Then MyFEMU = True
 
         WaterActionfactor = 1.0
         WaterResistanceFactor = 1.0
