@@ -169,7 +169,7 @@ Start:
         Array_TransferSingleRowToDoubleArray(eW, MyW.QL, MyN)
 
         Dim IncludeUndrainedload As Boolean = False
-        If MyST.UndrainedAnalysis = 3 Then
+        If MyST.UndrainedAnalysis = UndrainedAnalysisCode.Undrained Then
             IncludeUndrainedload = True
         End If
 
