@@ -177,7 +177,7 @@ Partial Module MOD_DeepCalculator
         ' down.
         Array_TransferSingleRowToDoubleArray(VIVB, MyW.QL, MyN)
 
-        If MyST.UndrainedAnalysis = 3 Then UseRankineReductionPushB = True
+        If MyST.UndrainedAnalysis = UndrainedAnalysisCode.Undrained Then UseRankineReductionPushB = True
 
         FR_Water = 1
         FloodFactorR = 1
