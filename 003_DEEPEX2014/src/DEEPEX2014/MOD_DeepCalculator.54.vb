@@ -206,7 +206,7 @@ Startover:
             Place_LineLoadQ(MyN, QL, MyW, MyST, MyGWT, MyB, SurfaceEL, DR_Side, Windex, DS, TempUserCode, SoilCase1, UseStandardFactorB, StandardFactor, EchoString, MySpaceS)
             Array_TransferSingleRowToDoubleArray(QL, MyW.QL, MyN)
 
-            If MyST.UndrainedAnalysis = 3 Then
+            If MyST.UndrainedAnalysis = UndrainedAnalysisCode.Undrained Then
                 DebugWarn = True
             End If
 
