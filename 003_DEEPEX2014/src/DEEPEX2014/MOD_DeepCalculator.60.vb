@@ -133,7 +133,7 @@ Partial Module MOD_DeepCalculator
 
         '===Check for Undrained Analysis==============================
         Dim UseUndrained As Boolean = False
-        If MyST.UndrainedAnalysis = 3 Then UseUndrained = True
+        If MyST.UndrainedAnalysis = UndrainedAnalysisCode.Undrained Then UseUndrained = True
 
         If OptRecordXML = True Then
             MyXML.Add_SimpleText(" ")
