@@ -68,7 +68,7 @@ Partial Module MOD_DeepCalculator
         ' The line loads are kept in column MyN of the wall's load table.
         Mod_Math.Array_TransferSingleRowToDoubleArray(lvi, MyW.QL, MyN)
         Dim bOppositeDirection As Boolean = False
-        If MyST.UndrainedAnalysis = 3 Then bOppositeDirection = True
+        If MyST.UndrainedAnalysis = UndrainedAnalysisCode.Undrained Then bOppositeDirection = True
         Dim WaveFactorUnfavorable As Double
         Dim FloodWallFactorUnfavorable As Double
         Dim FloodWallFactorResistive As Double = 1
