@@ -294,7 +294,7 @@ Partial Module MOD_DeepCalculator
         KP = 1 / K1
         '
         If OptRecordXML And Not (sv = 0) Then
-            If SPR.SoilType(MyN) = 1 And ST.UndrainedAnalysis = 3 Then
+            If SPR.SoilType(MyN) = 1 And ST.UndrainedAnalysis = UndrainedAnalysisCode.Undrained Then
                 MyXML.Add_SimpleEqual(Mod_Math.GREEK_PHI, "u.stage." & MyN, Math.Round(SPR.Fr(MyN) * 180 / Math.PI, 2), "deg.")
                 MyXML.Add_SimpleEqual("Su", "stage." & MyN, Math.Round(SPR.c(MyN), 3), MyI.UnitS & " total stress undrained shear strength.")
                 MyXML.Add_SimpleEqual(Mod_Math.GREEK_Sigma, "v.tot", Math.Round(sv, 3), MyI.UnitS & " total vertical stress.")
@@ -324,7 +324,7 @@ Partial Module MOD_DeepCalculator
             FRICMsg(2) = "- 2 c (K" : DENMsg(2) = "a.h"
             FRICMsg(3) = " (1+ " & Mod_Math.GREEK_ALPHA : DENMsg(3) = "KaC"
             FRICMsg(4) = "))" : NAmsg(4) = "0.5"
-            If SPR.SoilType(MyN) = 1 And ST.UndrainedAnalysis = 3 Then
+            If SPR.SoilType(MyN) = 1 And ST.UndrainedAnalysis = UndrainedAnalysisCode.Undrained Then
                 DENMsg(1) = "v.tot" : FRICMsg(2) = "- 2 Su (K"
             End If
             MyXML.Add_MergeGeneric(Mod_Math.GREEK_Sigma, "h.a.Rankine", DIVMsg, FRICMsg, DENMsg, NAmsg, Math.Round(SPR.Sa(MyN), 3), MyI.UnitS & " for horizontal ground.")
@@ -345,7 +345,7 @@ Partial Module MOD_DeepCalculator
             FRICMsg(2) = "+ 2 c (K" : DENMsg(2) = "p.h"
             FRICMsg(3) = " (1+ " & Mod_Math.GREEK_ALPHA : DENMsg(3) = "KpC"
             FRICMsg(4) = "))" : NAmsg(4) = "0.5"
-            If SPR.SoilType(MyN) = 1 And ST.UndrainedAnalysis = 3 Then
+            If SPR.SoilType(MyN) = 1 And ST.UndrainedAnalysis = UndrainedAnalysisCode.Undrained Then
                 DENMsg(1) = "v.tot" : FRICMsg(2) = "+ 2 Su (K"
             End If
             MyXML.Add_MergeGeneric(Mod_Math.GREEK_Sigma, "h.p.Rankine", DIVMsg, FRICMsg, DENMsg, NAmsg, Math.Round(SPR.Sp(MyN), 3), MyI.UnitS & " for horizontal ground.")
