@@ -62,7 +62,7 @@ Partial Module MOD_DeepCalculator
 
         ' No steps are recorded when the vertical stress is exactly 0.
         If OptRecordXML = True And V4 <> 0 Then
-            If SPR.SoilType(MyN) = 1 And ST.UndrainedAnalysis = 3 Then
+            If SPR.SoilType(MyN) = 1 And ST.UndrainedAnalysis = UndrainedAnalysisCode.Undrained Then
                 MyXML.Add_SimpleEqual(GREEK_PHI, "u.stage." & MyN, Math.Round(SPR.Fr(MyN) * 180 / Math.PI, 2), "deg.")
                 MyXML.Add_SimpleEqual("Su", "stage." & MyN, Math.Round(SPR.c(MyN), 3), MyI.UnitS & " total stress undrained shear strength.")
                 MyXML.Add_SimpleEqual(GREEK_Sigma, "v.tot", Math.Round(V4, 3), MyI.UnitS & " total vertical stress.")
@@ -98,7 +98,7 @@ Partial Module MOD_DeepCalculator
             sSym(4) = "))"
             sExp(4) = "0.5"
 
-            If SPR.SoilType(MyN) = 1 And ST.UndrainedAnalysis = 3 Then
+            If SPR.SoilType(MyN) = 1 And ST.UndrainedAnalysis = UndrainedAnalysisCode.Undrained Then
                 sSub(1) = "v.tot"
                 sSym(2) = "+ 2 Su (K"
             End If
