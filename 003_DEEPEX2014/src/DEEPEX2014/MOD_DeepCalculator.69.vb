@@ -385,7 +385,7 @@ Partial Module MOD_DeepCalculator
             ' uses its own column. Stages with UndrainedAnalysis 3 are not processed here, and
             ' stages with 0 exit inside.
             For i = 0 To MyST.Count - 1
-                If MyST(i).UndrainedAnalysis <> 3 Then
+                If MyST(i).UndrainedAnalysis <> UndrainedAnalysisCode.Undrained Then
 
                     SetUp_SuSVE_ClayStrengths(i, _
                      MyNo, _
@@ -398,7 +398,7 @@ Partial Module MOD_DeepCalculator
             Next
         Else
             For i = 0 To MyST.Count - 1
-                If MyST(i).UndrainedAnalysis <> 3 Then
+                If MyST(i).UndrainedAnalysis <> UndrainedAnalysisCode.Undrained Then
                     SetUp_SuSVE_ClayStrengths(i, _
                          i, _
                          MyW, _
