@@ -472,7 +472,7 @@ Partial Module MOD_DeepCalculator
         ''' <param name="MyI"></param>
         ''' <remarks></remarks>
 
-        If MyST.UndrainedAnalysis = 0 Then Exit Sub
+        If MyST.UndrainedAnalysis = UndrainedAnalysisCode.Drained Then Exit Sub
 
         Dim i As Integer
         Dim MaxI As Integer 'This is actually a GETUPPERBOUND value so often "+1"
