@@ -566,7 +566,7 @@ Partial Module MOD_DeepCalculator
         If MySoils(S.SoilIndex(MyN)).UseClaySVEslope = False Then Exit Sub
 
         ' In mode 2, only clays not flagged as drained are changed.
-        If MyST.UndrainedAnalysis = 2 Then
+        If MyST.UndrainedAnalysis = UndrainedAnalysisCode.Soil Then
             If MySoils(S.SoilIndex(MyN)).IsDrained Then Exit Sub
         End If
 
