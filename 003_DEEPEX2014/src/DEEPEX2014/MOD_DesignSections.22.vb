@@ -111,7 +111,7 @@ Partial Module MOD_DesignSections
         Dim UseNetWaterB As Boolean = MOD_Stages.UseNetWaterMethod(DS.Staging(0).S(MyN), TempUserCode.S(0))
         Dim PreviousStabilized As Boolean = False
         ' Only mode 3 sets PreviousStabilized, which is passed on to the toe calculation.
-        If DS.Staging(0).S(MyN).UndrainedAnalysis = 3 Then
+        If DS.Staging(0).S(MyN).UndrainedAnalysis = UndrainedAnalysisCode.Undrained Then
             PreviousStabilized = True
         End If
 
