@@ -158,7 +158,7 @@ Partial Module MOD_DrawDeepEX2D
                         ' followed by UnitC.
                         If Not DG_DS Then
                             If Soils(MyB.MyLayers(n).LayerIndx).SoilType = soilTypes.Cohesive And mystring2.StartsWith("Su") Then
-                                If DS.Staging(0).S(MyN).UndrainedAnalysis <> 3 Then
+                                If DS.Staging(0).S(MyN).UndrainedAnalysis <> UndrainedAnalysisCode.Undrained Then
                                     If Soils(MyB.MyLayers(n).LayerIndx).UseClaySVEslope Then
                                         SoilC = Soils(MyB.MyLayers(n).LayerIndx).SuStart
                                         SoilsPropertieString(n) = mystring2 & Math.Round(SoilC, iDVprec) & DS.ProjectInfo.UnitC & " + " &
