@@ -230,11 +230,11 @@ Partial Module MOD_DeepCommandCenter
                     i_A1 = DS.StageCur
                     Select Case nB
                         Case 23
-                            DS.Staging(0).S(i_A1).UndrainedAnalysis = 0
+                            DS.Staging(0).S(i_A1).UndrainedAnalysis = UndrainedAnalysisCode.Drained
                         Case 24
-                            DS.Staging(0).S(i_A1).UndrainedAnalysis = 1
+                            DS.Staging(0).S(i_A1).UndrainedAnalysis = UndrainedAnalysisCode.UndrainedAll
                         Case 25
-                            DS.Staging(0).S(i_A1).UndrainedAnalysis = 2
+                            DS.Staging(0).S(i_A1).UndrainedAnalysis = UndrainedAnalysisCode.Soil
                     End Select
                     If DS.UseRightWall = True And DS.GetNumberOfWalls > 0 Then
                         DS.Staging(1).S(i_A1).UndrainedAnalysis = DS.Staging(0).S(i_A1).UndrainedAnalysis
@@ -477,11 +477,11 @@ Partial Module MOD_DeepCommandCenter
                     i_A1 = DS.StageCur
                     Select Case nB
                         Case 23
-                            DS.Staging(1).S(i_A1).UndrainedAnalysis = 0
+                            DS.Staging(1).S(i_A1).UndrainedAnalysis = UndrainedAnalysisCode.Drained
                         Case 24
-                            DS.Staging(1).S(i_A1).UndrainedAnalysis = 1
+                            DS.Staging(1).S(i_A1).UndrainedAnalysis = UndrainedAnalysisCode.UndrainedAll
                         Case 25
-                            DS.Staging(1).S(i_A1).UndrainedAnalysis = 2
+                            DS.Staging(1).S(i_A1).UndrainedAnalysis = UndrainedAnalysisCode.Soil
                     End Select
                     If DS.UseRightWall = True And DS.GetNumberOfWalls > 0 Then
                         DS.Staging(0).S(i_A1).UndrainedAnalysis = DS.Staging(1).S(i_A1).UndrainedAnalysis
