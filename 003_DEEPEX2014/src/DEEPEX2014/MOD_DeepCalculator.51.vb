@@ -363,14 +363,12 @@ reindex2:
             Try
                 For KK = 0 To iPeel - NC
                     m2s(KK) = FX_M1N(MyN, DL, EL, QL, ToeIndexes(KK), ToeIndexes(KK + 1), MyW)
-                    Dim FxM1 As Double = FX_M1(MyN, DL, EL, QL, ToeIndexes(KK), ToeIndexes(KK + 1), MyW, Winst)
-                    m2s(KK) = FxM1
+                    m2s(KK) = FX_M1(MyN, DL, EL, QL, ToeIndexes(KK), ToeIndexes(KK + 1), MyW, Winst)
                 Next KK
             Catch ex As Exception
                 For KK = 0 To iPeel - 1
                     m2s(KK) = FX_M1N(MyN, DL, EL, QL, ToeIndexes(KK), ToeIndexes(KK + 1), MyW)
-                    Dim FxM1 As Double = FX_M1(MyN, DL, EL, QL, ToeIndexes(KK), ToeIndexes(KK + 1), MyW, Winst)
-                    m2s(KK) = FxM1
+                    m2s(KK) = FX_M1(MyN, DL, EL, QL, ToeIndexes(KK), ToeIndexes(KK + 1), MyW, Winst)
                 Next KK
             End Try
         Else  'when fixity is placed, as opposed to virtual base at Mo=0
