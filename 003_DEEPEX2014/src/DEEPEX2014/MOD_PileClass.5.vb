@@ -222,19 +222,19 @@ Partial Module MOD_PileClass
                     ' labelled only when its size exceeds both ends; i = -1 means none did.
                     If OptAtLeastOne = False Then
                         i = 0
-                        X1 = Yo + (MyG.Ymax - W.Z(i)) * yScale + VALJ(i) * SCLDraw * Math.Sin(Ang) + Offset * Math.Sin(Ang) * yScale
-                        Y1 = Xo + (W.X(i) - MyG.Xmin) * xScale - VALJ(i) * SCLDraw * Math.Cos(Ang) - Offset * Math.Cos(Ang) * xScale
+                        Y1 = Yo + (MyG.Ymax - W.Z(i)) * yScale + VALJ(i) * SCLDraw * Math.Sin(Ang) + Offset * Math.Sin(Ang) * yScale
+                        X1 = Xo + (W.X(i) - MyG.Xmin) * xScale - VALJ(i) * SCLDraw * Math.Cos(Ang) - Offset * Math.Cos(Ang) * xScale
                         If VALJ(i) <> 0 Then
                             S = Math.Round(VALJ(i), iR) & MyUnit
-                            g.DrawString(S, MyFontSmall, Brushes.Black, Y1, X1)
+                            g.DrawString(S, MyFontSmall, Brushes.Black, X1, Y1)
                         End If
                         Dim rMax As Double = Math.Abs(VALJ(i))
                         i = imax
-                        X1 = Yo + (MyG.Ymax - W.Z(i)) * yScale + VALJ(i) * SCLDraw * Math.Sin(Ang) + Offset * Math.Sin(Ang) * yScale
-                        Y1 = Xo + (W.X(i) - MyG.Xmin) * xScale - VALJ(i) * SCLDraw * Math.Cos(Ang) - Offset * Math.Cos(Ang) * xScale
+                        Y1 = Yo + (MyG.Ymax - W.Z(i)) * yScale + VALJ(i) * SCLDraw * Math.Sin(Ang) + Offset * Math.Sin(Ang) * yScale
+                        X1 = Xo + (W.X(i) - MyG.Xmin) * xScale - VALJ(i) * SCLDraw * Math.Cos(Ang) - Offset * Math.Cos(Ang) * xScale
                         If VALJ(i) <> 0 Then
                             S = Math.Round(VALJ(i), iR) & MyUnit
-                            g.DrawString(S, MyFontSmall, Brushes.Black, Y1, X1)
+                            g.DrawString(S, MyFontSmall, Brushes.Black, X1, Y1)
                         End If
                         Dim EVAL As Double = Math.Abs(VALJ(i))
                         rMax = Math.Max(EVAL, rMax)
@@ -246,11 +246,11 @@ Partial Module MOD_PileClass
                             End If
                         Next
                         If i > 0 Then
-                            X1 = Yo + (MyG.Ymax - W.Z(i)) * yScale + VALJ(i) * SCLDraw * Math.Sin(Ang) + Offset * Math.Sin(Ang) * yScale
-                            Y1 = Xo + (W.X(i) - MyG.Xmin) * xScale - VALJ(i) * SCLDraw * Math.Cos(Ang) - Offset * Math.Cos(Ang) * xScale
+                            Y1 = Yo + (MyG.Ymax - W.Z(i)) * yScale + VALJ(i) * SCLDraw * Math.Sin(Ang) + Offset * Math.Sin(Ang) * yScale
+                            X1 = Xo + (W.X(i) - MyG.Xmin) * xScale - VALJ(i) * SCLDraw * Math.Cos(Ang) - Offset * Math.Cos(Ang) * xScale
                             If VALJ(i) <> 0 Then
                                 S = Math.Round(VALJ(i), iR) & MyUnit
-                                g.DrawString(S, MyFontSmall, Brushes.Black, Y1, X1)
+                                g.DrawString(S, MyFontSmall, Brushes.Black, X1, Y1)
                             End If
                         End If
                     Else
@@ -258,45 +258,45 @@ Partial Module MOD_PileClass
                         ' checks.
                         If VALI(0) <> 0 Then
                             i = 0
-                            X1 = Yo + (MyG.Ymax - W.Z(i)) * yScale + VALJ(i) * SCLDraw * Math.Sin(Ang) + Offset * Math.Sin(Ang) * yScale
-                            Y1 = Xo + (W.X(i) - MyG.Xmin) * xScale - VALJ(i) * SCLDraw * Math.Cos(Ang) - Offset * Math.Cos(Ang) * xScale
+                            Y1 = Yo + (MyG.Ymax - W.Z(i)) * yScale + VALJ(i) * SCLDraw * Math.Sin(Ang) + Offset * Math.Sin(Ang) * yScale
+                            X1 = Xo + (W.X(i) - MyG.Xmin) * xScale - VALJ(i) * SCLDraw * Math.Cos(Ang) - Offset * Math.Cos(Ang) * xScale
                             S = Math.Round(VALJ(i), iR) & MyUnit
-                            g.DrawString(S, MyFontSmall, Brushes.Black, Y1, X1)
+                            g.DrawString(S, MyFontSmall, Brushes.Black, X1, Y1)
                         End If
                         i = imax
-                        X1 = Yo + (MyG.Ymax - W.Z(i)) * yScale + VALJ(i) * SCLDraw * Math.Sin(Ang) + Offset * Math.Sin(Ang) * yScale
-                        Y1 = Xo + (W.X(i) - MyG.Xmin) * xScale - VALJ(i) * SCLDraw * Math.Cos(Ang) - Offset * Math.Cos(Ang) * xScale
+                        Y1 = Yo + (MyG.Ymax - W.Z(i)) * yScale + VALJ(i) * SCLDraw * Math.Sin(Ang) + Offset * Math.Sin(Ang) * yScale
+                        X1 = Xo + (W.X(i) - MyG.Xmin) * xScale - VALJ(i) * SCLDraw * Math.Cos(Ang) - Offset * Math.Cos(Ang) * xScale
                         If VALJ(i) <> 0 Then
                             S = Math.Round(VALJ(i), iR) & MyUnit
-                            g.DrawString(S, MyFontSmall, Brushes.Black, Y1, X1)
+                            g.DrawString(S, MyFontSmall, Brushes.Black, X1, Y1)
                         End If
                     End If
                 Else
                     ' In switch mode, each interior station where VALI and VALJ differ gets both
                     ' values. The start shows VALJ and the end shows VALI.
                     i = 0
-                    X1 = Yo + (MyG.Ymax - W.Z(i)) * yScale + VALJ(i) * SCLDraw * Math.Sin(Ang) + Offset * Math.Sin(Ang) * yScale
-                    Y1 = Xo + (W.X(i) - MyG.Xmin) * xScale - VALJ(i) * SCLDraw * Math.Cos(Ang) - Offset * Math.Cos(Ang) * xScale
+                    Y1 = Yo + (MyG.Ymax - W.Z(i)) * yScale + VALJ(i) * SCLDraw * Math.Sin(Ang) + Offset * Math.Sin(Ang) * yScale
+                    X1 = Xo + (W.X(i) - MyG.Xmin) * xScale - VALJ(i) * SCLDraw * Math.Cos(Ang) - Offset * Math.Cos(Ang) * xScale
                     S = Math.Round(VALJ(i), iR) & MyUnit
-                    g.DrawString(S, MyFontSmall, Brushes.Black, Y1, X1)
+                    g.DrawString(S, MyFontSmall, Brushes.Black, X1, Y1)
                     For i = 1 To imax - 1
                         If VALI(i) <> VALJ(i) Then
-                            X1 = Yo + (MyG.Ymax - W.Z(i)) * yScale + VALI(i) * SCLDraw * Math.Sin(Ang) + Offset * Math.Sin(Ang) * yScale
-                            Y1 = Xo + (W.X(i) - MyG.Xmin) * xScale - VALI(i) * SCLDraw * Math.Cos(Ang) - Offset * Math.Cos(Ang) * xScale
+                            Y1 = Yo + (MyG.Ymax - W.Z(i)) * yScale + VALI(i) * SCLDraw * Math.Sin(Ang) + Offset * Math.Sin(Ang) * yScale
+                            X1 = Xo + (W.X(i) - MyG.Xmin) * xScale - VALI(i) * SCLDraw * Math.Cos(Ang) - Offset * Math.Cos(Ang) * xScale
                             S = Math.Round(VALI(i), iR) & MyUnit
-                            g.DrawString(S, MyFontSmall, Brushes.Black, Y1, X1)
+                            g.DrawString(S, MyFontSmall, Brushes.Black, X1, Y1)
 
-                            X1 = Yo + (MyG.Ymax - W.Z(i)) * yScale + VALJ(i) * SCLDraw * Math.Sin(Ang) + Offset * Math.Sin(Ang) * yScale
-                            Y1 = Xo + (W.X(i) - MyG.Xmin) * xScale - VALJ(i) * SCLDraw * Math.Cos(Ang) - Offset * Math.Cos(Ang) * xScale
+                            Y1 = Yo + (MyG.Ymax - W.Z(i)) * yScale + VALJ(i) * SCLDraw * Math.Sin(Ang) + Offset * Math.Sin(Ang) * yScale
+                            X1 = Xo + (W.X(i) - MyG.Xmin) * xScale - VALJ(i) * SCLDraw * Math.Cos(Ang) - Offset * Math.Cos(Ang) * xScale
                             S = Math.Round(VALJ(i), iR) & MyUnit
-                            g.DrawString(S, MyFontSmall, Brushes.Black, Y1, X1)
+                            g.DrawString(S, MyFontSmall, Brushes.Black, X1, Y1)
                         End If
                     Next
                     i = imax
-                    X1 = Yo + (MyG.Ymax - W.Z(i)) * yScale + VALI(i) * SCLDraw * Math.Sin(Ang) + Offset * Math.Sin(Ang) * yScale
-                    Y1 = Xo + (W.X(i) - MyG.Xmin) * xScale - VALI(i) * SCLDraw * Math.Cos(Ang) - Offset * Math.Cos(Ang) * xScale
+                    Y1 = Yo + (MyG.Ymax - W.Z(i)) * yScale + VALI(i) * SCLDraw * Math.Sin(Ang) + Offset * Math.Sin(Ang) * yScale
+                    X1 = Xo + (W.X(i) - MyG.Xmin) * xScale - VALI(i) * SCLDraw * Math.Cos(Ang) - Offset * Math.Cos(Ang) * xScale
                     S = Math.Round(VALI(i), iR) & MyUnit
-                    g.DrawString(S, MyFontSmall, Brushes.Black, Y1, X1)
+                    g.DrawString(S, MyFontSmall, Brushes.Black, X1, Y1)
                 End If
             Catch ex As Exception
 
