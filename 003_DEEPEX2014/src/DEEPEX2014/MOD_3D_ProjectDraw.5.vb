@@ -290,7 +290,7 @@ Partial Module MOD_3D_ProjectDraw
                 Dim InterFacRight, InterFacLeft As Boolean
 
 
-                Dim THETArad, CentAngDeg, EndAngDeg As Double
+                Dim THETArad, CentAngRad, EndAngDeg As Double
                 ' Section direction is AngleFromY in radians plus 90 degrees. For example, 30
                 ' degrees gives 2.094 rad, with cos -0.5 and sin 0.866.
                 THETArad = DS.AngleFromY * Math.PI / 180 + Math.PI / 2
@@ -342,11 +342,11 @@ Partial Module MOD_3D_ProjectDraw
                                                 DS.Staging(0).MyWall.Y) ^ 2) /
                                                MySP(i).S)
 
-                                CentAngDeg = FindAnglefromX(XendL, YendL, DS.Staging(0).MyWall.X,
+                                CentAngRad = FindAnglefromX(XendL, YendL, DS.Staging(0).MyWall.X,
                                                               DS.Staging(0).MyWall.Y)
                                 ' A crossing whose angle is outside 0..PI gets a negative step
                                 ' count, so k can reach the side behind the wall.
-                                If (CentAngDeg >= 0 And CentAngDeg <= Math.PI) = False Then
+                                If (CentAngRad >= 0 And CentAngRad <= Math.PI) = False Then
                                     LimTop = LimTop * -1
                                 End If
 
@@ -356,8 +356,8 @@ Partial Module MOD_3D_ProjectDraw
                                                  DS.Staging(0).MyWall.W * Math.Cos(THETArad))
                                 SuppY = (DS.Staging(0).MyWall.Y +
                                                  DS.Staging(0).MyWall.W * Math.Sin(THETArad))
-                                CentAngDeg = FindAnglefromX(XstartL, YstartL, SuppX, SuppY)
-                                If (CentAngDeg >= 0 And CentAngDeg <= Math.PI) = False Then
+                                CentAngRad = FindAnglefromX(XstartL, YstartL, SuppX, SuppY)
+                                If (CentAngRad >= 0 And CentAngRad <= Math.PI) = False Then
                                     LimBot = LimBot * -1
                                 End If
 
@@ -390,15 +390,15 @@ Partial Module MOD_3D_ProjectDraw
                                             MySP(i).S)
 
 
-                                CentAngDeg = FindAnglefromX(XendR, YendR, DS.Staging(1).MyWall.X,
+                                CentAngRad = FindAnglefromX(XendR, YendR, DS.Staging(1).MyWall.X,
                                                              DS.Staging(1).MyWall.Y)
-                                If (CentAngDeg >= 0 And CentAngDeg <= Math.PI) = False Then
+                                If (CentAngRad >= 0 And CentAngRad <= Math.PI) = False Then
                                     LimTop = LimTop * -1
                                 End If
 
-                                CentAngDeg = FindAnglefromX(XstartR, YstartR, DS.Staging(1).MyWall.X,
+                                CentAngRad = FindAnglefromX(XstartR, YstartR, DS.Staging(1).MyWall.X,
                                                             DS.Staging(1).MyWall.Y)
-                                If (CentAngDeg >= 0 And CentAngDeg <= Math.PI) = False Then
+                                If (CentAngRad >= 0 And CentAngRad <= Math.PI) = False Then
                                     LimBot = LimBot * -1
                                 End If
 
@@ -411,7 +411,7 @@ Partial Module MOD_3D_ProjectDraw
 
 
                         ' Change the angle to account for the rotation of the cross-section line
-                        CentAngDeg = DS.AngleFromY * Math.PI / 180 +
+                        CentAngRad = DS.AngleFromY * Math.PI / 180 +
                                         Math.PI
 
                         ' ADD THE WALEWIDTH
@@ -432,24 +432,24 @@ Partial Module MOD_3D_ProjectDraw
 
                             Select Case MySP(i).Type
                                 Case SupType.Tieback
-                                    DrawPlan_Tieback(g, MySP(i), P3.Tiebacks(MySP(i).Index), MyN, MyXo, MyYo, Ypos, MyG, MyI, Xpos, CentAngDeg)
+                                    DrawPlan_Tieback(g, MySP(i), P3.Tiebacks(MySP(i).Index), MyN, MyXo, MyYo, Ypos, MyG, MyI, Xpos, CentAngRad)
 
                                 Case SupType.Strut
-                                    DrawPlan_Strut(g, MySP(i), P3.Struts(MySP(i).Index), MyN, MyXo, MyYo, Ypos, MyG, MyI, DS, Xpos, CentAngDeg, P3)
+                                    DrawPlan_Strut(g, MySP(i), P3.Struts(MySP(i).Index), MyN, MyXo, MyYo, Ypos, MyG, MyI, DS, Xpos, CentAngRad, P3)
                                 Case SupType.Raker
-                                    DrawPlan_Raker(g, MySP(i), P3.Struts(MySP(i).Index), MyN, MyXo, MyYo, Ypos, MyG, MyI, DS, Xpos, CentAngDeg, P3)
+                                    DrawPlan_Raker(g, MySP(i), P3.Struts(MySP(i).Index), MyN, MyXo, MyYo, Ypos, MyG, MyI, DS, Xpos, CentAngRad, P3)
 
                                 Case SupType.ConcreteSlab
 
-                                    DrawPlan_FloorSlab(g, MySP(i), P3.Slabs(MySP(i).Index), MyN, MyXo, MyYo, Ypos, MyG, MyI, SCLLOAD, Xpos, CentAngDeg, P3)
+                                    DrawPlan_FloorSlab(g, MySP(i), P3.Slabs(MySP(i).Index), MyN, MyXo, MyYo, Ypos, MyG, MyI, SCLLOAD, Xpos, CentAngRad, P3)
 
                                 Case SupType.FixedSupport
                                     DrawPlan_FixedSupport(g, MySP(i), MyN, MyXo, MyYo,
-                                                          Ypos, MyG, MyI, Xpos, CentAngDeg)
+                                                          Ypos, MyG, MyI, Xpos, CentAngRad)
 
                                 Case SupType.SpringSupport
                                     DrawPlan_SpringSupport(g, MySP(i), MyN, MyXo, MyYo,
-                                                  Ypos, MyG, MyI, DS, Xpos, CentAngDeg)
+                                                  Ypos, MyG, MyI, DS, Xpos, CentAngRad)
                             End Select
                         Next
                     End If
