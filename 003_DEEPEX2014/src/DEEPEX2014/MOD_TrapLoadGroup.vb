@@ -765,7 +765,7 @@ Public Module MOD_TrapLoadGroup
                 mm.BackColor = Color.White
                 mm.UseBackColor = True
                 mm.MarkSize = 4
-                mm.MarkStyle = 4
+                mm.MarkStyle = MODgraphs.MyMarkStyle.Circle
             Else
                 penP.Width = 1
                 penP.Color = Color.DimGray
@@ -775,7 +775,7 @@ Public Module MOD_TrapLoadGroup
                 mm.BackColor = Color.White
                 mm.UseBackColor = False
                 mm.MarkSize = 4
-                mm.MarkStyle = 4
+                mm.MarkStyle = MODgraphs.MyMarkStyle.Circle
             End If
             'get alpha transparency
             If ShowTransparentB Then
@@ -1840,7 +1840,7 @@ Public Module MOD_TrapLoadGroup
                 mm.BackColor = Color.White
                 mm.UseBackColor = True
                 mm.MarkSize = 4
-                mm.MarkStyle = 4
+                mm.MarkStyle = MODgraphs.MyMarkStyle.Circle
             Else
                 penP.Width = 1
                 penP.Color = Color.DimGray
@@ -1850,7 +1850,7 @@ Public Module MOD_TrapLoadGroup
                 mm.BackColor = Color.White
                 mm.UseBackColor = False
                 mm.MarkSize = 4
-                mm.MarkStyle = 4
+                mm.MarkStyle = MODgraphs.MyMarkStyle.Circle
             End If
             'get alpha transparency
             If ShowTransparentB Then
