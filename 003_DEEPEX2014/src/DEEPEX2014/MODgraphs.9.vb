@@ -96,7 +96,7 @@ Partial Module MODgraphs
             If MyG.LogScaleX = False Then
                 ' MarkStyle 0 draws only the polyline. A negative MarkStyle matches neither
                 ' branch, so it draws no lines or markers, though the labels below still follow.
-                If MyD.MarkStyle = 0 Then
+                If MyD.MarkStyle = MyMarkStyle.Empty Then
                     For i = 1 To nData
                         x2 = Xo + (Xval(i) - Xdmin) * xd * ScaleX
                         y2 = Yo + (Yval(i) - Ydmin) * yd * ScaleY
@@ -167,7 +167,7 @@ Partial Module MODgraphs
 
             Else
 
-                If MyD.MarkStyle = 0 Then
+                If MyD.MarkStyle = MyMarkStyle.Empty Then
                     For i = 1 To nData
                         x2 = Xo + (Math.Log(Xval(i), 10) - MyLogXascale) * xd * ScaleX
                         y2 = Yo + (Yval(i) - Ydmin) * yd * ScaleY
@@ -581,7 +581,7 @@ Partial Module MODgraphs
             End If
             y1 = Yo + (val(0).Y - Ydmin) * yd * ScaleY
             If MyG.LogScaleX = False Then
-                If MyD.MarkStyle = 0 Then
+                If MyD.MarkStyle = MyMarkStyle.Empty Then
                     For i = 1 To val.Count - 1
                         x2 = Xo + (val(i).X - Xdmin) * xd * ScaleX
                         y2 = Yo + (val(i).Y - Ydmin) * yd * ScaleY
@@ -648,7 +648,7 @@ Partial Module MODgraphs
 
             Else
 
-                If MyD.MarkStyle = 0 Then
+                If MyD.MarkStyle = MyMarkStyle.Empty Then
                     For i = 1 To val.Count - 1
                         x2 = Xo + (Math.Log(val(i).X, 10) - MyLogXascale) * xd * ScaleX
                         y2 = Yo + (val(i).Y - Ydmin) * yd * ScaleY
