@@ -196,7 +196,7 @@ Partial Module MOD_DrawHelicalPileResults
             ' skipped, but the total response curve below is still drawn.
             If RES.PYcriteria IsNot Nothing Then
                 If RES.PYcriteria(MyN).PY IsNot Nothing Then
-                    MySeriesSetting.MarkStyle = 0
+                    MySeriesSetting.MarkStyle = MODgraphs.MyMarkStyle.Empty
                     MySeriesSetting.UseLine = True
                     ' PY entries and MOD_Helical.PileSettlementCriteria share the index i1. The
                     ' criteria list must therefore have at least as many entries as PY, in the
@@ -208,7 +208,7 @@ Partial Module MOD_DrawHelicalPileResults
                             ' Resets the shared settings for each criterion, so the marker style
                             ' set for a previous Pult point does not leak into this curve.
                             DefaultSingleDataSeriesSettings(MySeriesSetting, MOD_Helical.PileSettlementCriteria(i1).MyColor)
-                            MySeriesSetting.MarkStyle = 0
+                            MySeriesSetting.MarkStyle = MODgraphs.MyMarkStyle.Empty
                             MySeriesSetting.ForeColor = MOD_Helical.PileSettlementCriteria(i1).MyColor
                             MySeriesSetting.MyPen.Color = MOD_Helical.PileSettlementCriteria(i1).MyColor
                             MySeriesSetting.FillSeries = False
@@ -217,7 +217,7 @@ Partial Module MOD_DrawHelicalPileResults
                                         G1, MySeriesSetting, G1.ScaleX, xl, Xo, i2, False, "", 2, Brushes.LightBlue, False, G1, 2, MyFont)
 
                             If RES.PYcriteria(MyN).HasPult(i1) = True Then
-                                MySeriesSetting.MarkStyle = 3
+                                MySeriesSetting.MarkStyle = MODgraphs.MyMarkStyle.Square
                                 MySeriesSetting.MarkSize = 5
                                 Sx = vbNewLine + MOD_Helical.PileSettlementCriteria(i1).Name + vbNewLine
                                 Draw_NewSingleMarker(g, RES.PYcriteria(MyN).Pult(i1), RES.PYcriteria(MyN).yUlt(i1), 1.0#, G1, MySeriesSetting,
