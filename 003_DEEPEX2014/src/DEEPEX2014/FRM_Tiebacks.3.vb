@@ -48,7 +48,7 @@ Partial Public Class FRM_Tiebacks
                 r = MsgBox(xMessage, MsgBoxStyle.OkCancel, MyProgName & ": Unreasonable densification factor")
                 ' MsgBox returns 1 only for OK. Cancel or closing the box throws, so the value is
                 ' rejected and focus stays in the box.
-                If r <> 1 Then
+                If r <> MsgBoxResult.Ok Then
                     Throw New Exception(xMessage)
                 End If
             End If
