@@ -51,7 +51,7 @@ Partial Public Class FormMainNew
                         ' without moving anything or redrawing.
                         buttonPressed = MsgBox(strMessage, MsgBoxStyle.OkCancel, MyProgName & ": " & "Warning Results will be reset.")
 
-                        If buttonPressed <> 1 Then
+                        If buttonPressed <> MsgBoxResult.Ok Then
                             SEL_T = SEL_ITEM_NOTHING
                             Object_Dragging = False
                             Exit Try
