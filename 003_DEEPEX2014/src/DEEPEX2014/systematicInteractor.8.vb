@@ -142,25 +142,25 @@ Partial Class systematicInteractor
             SoilIndx = boring.MyLayers(i).LayerIndx
             ' Mode 1 makes every SoilType 1 layer undrained. Modes 2 and 3 do so only for layers
             ' also flagged IsUndrained.
-            If DS.Staging(0).S(stg).UndrainedAnalysis = 1 Then
+            If DS.Staging(0).S(stg).UndrainedAnalysis = UndrainedAnalysisCode.UndrainedAll Then
                 If Mysoils(SoilIndx).SoilType = 1 Then
                     outputFile.WriteLine("undrained " + CStr(i))
                 End If
-            ElseIf DS.Staging(0).S(stg).UndrainedAnalysis = 2 Then
+            ElseIf DS.Staging(0).S(stg).UndrainedAnalysis = UndrainedAnalysisCode.Soil Then
                 If Mysoils(SoilIndx).IsUndrained = True And Mysoils(SoilIndx).SoilType = 1 Then
                     outputFile.WriteLine("undrained " + CStr(i))
                 End If
-            ElseIf DS.Staging(0).S(stg).UndrainedAnalysis = 3 Then
+            ElseIf DS.Staging(0).S(stg).UndrainedAnalysis = UndrainedAnalysisCode.Undrained Then
                 If Mysoils(SoilIndx).IsUndrained = True And Mysoils(SoilIndx).SoilType = 1 Then
                     outputFile.WriteLine("undrained " + CStr(i))
                 End If
-            ElseIf DS.Staging(0).S(stg).UndrainedAnalysis = 0 Then
+            ElseIf DS.Staging(0).S(stg).UndrainedAnalysis = UndrainedAnalysisCode.Drained Then
                 If stg > 0 And Mysoils(SoilIndx).SoilType = 1 Then
-                    If DS.Staging(0).S(stg - 1).UndrainedAnalysis = 1 Then
+                    If DS.Staging(0).S(stg - 1).UndrainedAnalysis = UndrainedAnalysisCode.UndrainedAll Then
                         outputFile.WriteLine("StrengthChange" + " " + CStr(i) + " " + CStr(Mysoils(SoilIndx).c * DS.ProjectInfo.ConvC) + " " + CStr(Mysoils(SoilIndx).FR) + " " + CStr(Mysoils(SoilIndx).FR))
-                    ElseIf DS.Staging(0).S(stg - 1).UndrainedAnalysis = 2 And Mysoils(SoilIndx).IsUndrained Then
+                    ElseIf DS.Staging(0).S(stg - 1).UndrainedAnalysis = UndrainedAnalysisCode.Soil And Mysoils(SoilIndx).IsUndrained Then
                         outputFile.WriteLine("StrengthChange" + " " + CStr(i) + " " + CStr(Mysoils(SoilIndx).c * DS.ProjectInfo.ConvC) + " " + CStr(Mysoils(SoilIndx).FR) + " " + CStr(Mysoils(SoilIndx).FR))
-                    ElseIf DS.Staging(0).S(stg - 1).UndrainedAnalysis = 3 And Mysoils(SoilIndx).IsUndrained Then
+                    ElseIf DS.Staging(0).S(stg - 1).UndrainedAnalysis = UndrainedAnalysisCode.Undrained And Mysoils(SoilIndx).IsUndrained Then
                         outputFile.WriteLine("StrengthChange" + " " + CStr(i) + " " + CStr(Mysoils(SoilIndx).c * DS.ProjectInfo.ConvC) + " " + CStr(Mysoils(SoilIndx).FR) + " " + CStr(Mysoils(SoilIndx).FR))
                     End If
                 End If
