@@ -225,7 +225,7 @@ Partial Module MOD_DeepCalculator
         ' way, clay cohesion is divided by F_Su, and every other soil type is divided by F_C.
         If tempCLS.SoilType = 1 Then
 
-            If MyST.UndrainedAnalysis > 0 Then
+            If MyST.UndrainedAnalysis > UndrainedAnalysisCode.Drained Then
                 MySP.Fr(MyN) = 0
                 MySP.c(MyN) = tempCLS.Su
             End If
