@@ -565,7 +565,7 @@ Module MOD_ABUTMENT_PILE_CALCS
             Dim ULTRA As Boolean = False
             ' ULTRA is worked out only in mode 1. Once any stage uses a non-service code it stays
             ' True and applies to every stage's load.
-            If DS.PileAbutmentPileMODE = 1 Then
+            If DS.PileAbutmentPileMODE = DesignSection.PileAbutmentPileMODE_ULT Then
                 'lateral pile group mode does the load based upon the Pile Capacity
                 For Cstage As Integer = 0 To nStages
                     Dim nCD As New General_SoilCode
