@@ -1314,7 +1314,7 @@ Partial Module MOD_SoilReinforcement
 
             If DS.SoilReinforcements Is Nothing Then Return RET
             Dim LrSl As Double = 1.0#
-            If SL.SUP_Type = 3 Then Return RET
+            If SL.SUP_Type = eTypeOfBearingSupport.LimitEquilibriumWinkler Then Return RET
             Try
                 n = DS.SoilReinforcements.Count - 1
 
