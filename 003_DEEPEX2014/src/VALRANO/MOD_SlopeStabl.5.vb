@@ -63,11 +63,11 @@ Partial Module MOD_SlopeStabl
                             ANGz = DS.Supports(i).Angle * (PI / 180)
                             ANGzRev = ANGz + PI
                             Select Case SL.SUP_Type
-                                Case 0
+                                Case CONSTANTS_E.Reinforcement_Calc_Type.STRENGTH_NORMAL
                                     SupportFORCE = DS.Supports(i).Fx(MyN)
-                                Case 1
+                                Case CONSTANTS_E.Reinforcement_Calc_Type.ALLOWABLE
                                     SupportFORCE = DS.Supports(i).Pall(MyN)
-                                Case 2
+                                Case CONSTANTS_E.Reinforcement_Calc_Type.ULTIMATE_LRFD
                                     SupportFORCE = DS.Supports(i).Pult(MyN)
                             End Select
                             ' The force is spread over the horizontal spacing and reversed in
@@ -85,11 +85,11 @@ Partial Module MOD_SlopeStabl
                                 ' 1.0004 passes and 1.0006 is skipped.
                                 If iE >= 0 And Round(EFFlengthFACTOR, 3) <= 1 Then
                                     Select Case SL.SUP_Type
-                                        Case 0
+                                        Case CONSTANTS_E.Reinforcement_Calc_Type.STRENGTH_NORMAL
                                             FORCE_VERT = DS.Supports(i).Fx(MyN)
-                                        Case 1
+                                        Case CONSTANTS_E.Reinforcement_Calc_Type.ALLOWABLE
                                             FORCE_VERT = DS.Supports(i).Pall(MyN)
-                                        Case 2
+                                        Case CONSTANTS_E.Reinforcement_Calc_Type.ULTIMATE_LRFD
                                             FORCE_VERT = DS.Supports(i).Pult(MyN)
                                     End Select
                                     ' The force is scaled by the mobilized factor and spread per
@@ -119,11 +119,11 @@ Partial Module MOD_SlopeStabl
                             ANGz = DS.Supports(i).Angle * (PI / 180)
                             ANGzRev = ANGz + PI
                             Select Case SL.SUP_Type
-                                Case 0
+                                Case CONSTANTS_E.Reinforcement_Calc_Type.STRENGTH_NORMAL
                                     SupportFORCE = DS.Supports(i).Fx(MyN)
-                                Case 1
+                                Case CONSTANTS_E.Reinforcement_Calc_Type.ALLOWABLE
                                     SupportFORCE = DS.Supports(i).Pall(MyN)
-                                Case 2
+                                Case CONSTANTS_E.Reinforcement_Calc_Type.ULTIMATE_LRFD
                                     SupportFORCE = DS.Supports(i).Pult(MyN)
                             End Select
                             SupportFORCE = -(SupportFORCE / DS.Supports(i).S)
@@ -137,11 +137,11 @@ Partial Module MOD_SlopeStabl
                             ANGz = DS.Supports(i).Angle * (PI / 180)
                             ANGzRev = ANGz + PI
                             Select Case SL.SUP_Type
-                                Case 0
+                                Case CONSTANTS_E.Reinforcement_Calc_Type.STRENGTH_NORMAL
                                     SupportFORCE = DS.Supports(i).Fx(MyN)
-                                Case 1
+                                Case CONSTANTS_E.Reinforcement_Calc_Type.ALLOWABLE
                                     SupportFORCE = DS.Supports(i).Pall(MyN)
-                                Case 2
+                                Case CONSTANTS_E.Reinforcement_Calc_Type.ULTIMATE_LRFD
                                     SupportFORCE = DS.Supports(i).Pult(MyN)
                             End Select
                             SupportFORCE = -(SupportFORCE / DS.Supports(i).S)
@@ -163,11 +163,11 @@ Partial Module MOD_SlopeStabl
                             ANGz = DS.Supports(i).Angle * (PI / 180)
                             ANGzRev = ANGz + PI
                             Select Case SL.SUP_Type
-                                Case 0
+                                Case CONSTANTS_E.Reinforcement_Calc_Type.STRENGTH_NORMAL
                                     SupportFORCE = DS.Supports(i).Fx(MyN)
-                                Case 1
+                                Case CONSTANTS_E.Reinforcement_Calc_Type.ALLOWABLE
                                     SupportFORCE = DS.Supports(i).Pall(MyN)
-                                Case 2
+                                Case CONSTANTS_E.Reinforcement_Calc_Type.ULTIMATE_LRFD
                                     SupportFORCE = DS.Supports(i).Pult(MyN)
                             End Select
                             SupportFORCE = -(SupportFORCE / DS.Supports(i).S)
@@ -179,7 +179,7 @@ Partial Module MOD_SlopeStabl
                             ' positive capacity beyond it.
                             If iE >= 0 And EFFlength > 0 Then
                                 Select Case SL.SUP_Type
-                                    Case 0
+                                    Case CONSTANTS_E.Reinforcement_Calc_Type.STRENGTH_NORMAL
                                         FORCE_VERT = DS.Supports(i).Fx(MyN)
                                         EFFlengthFACTOR = EFFlength / DS.Supports(i).SoilReinfResults(MyN).sFu(0)
                                         If tFacing > 0 Then
@@ -189,7 +189,7 @@ Partial Module MOD_SlopeStabl
                                             Dim tFAULT As Double = tFacing + (DS.Supports(i).SoilReinfResults(MyN).sFu(0) - DS.Supports(i).SoilReinfResults(MyN).sFu(iE))
                                             FORCE_VERT = Math.Min(tFAULT, FORCE_VERT)
                                         End If
-                                    Case 1
+                                    Case CONSTANTS_E.Reinforcement_Calc_Type.ALLOWABLE
                                         FORCE_VERT = DS.Supports(i).PallSTR(MyN)
                                         ' This is the lesser of the allowable structural force and
                                         ' the geotechnical capacity over FS_GEO. For example,
@@ -199,7 +199,7 @@ Partial Module MOD_SlopeStabl
                                             Dim tFAULT As Double = tFacing + (DS.Supports(i).SoilReinfResults(MyN).sFu(0) - DS.Supports(i).SoilReinfResults(MyN).sFu(iE))
                                             FORCE_VERT = Math.Min(tFAULT, FORCE_VERT)
                                         End If
-                                    Case 2
+                                    Case CONSTANTS_E.Reinforcement_Calc_Type.ULTIMATE_LRFD
                                         FORCE_VERT = DS.Supports(i).PultSTR(MyN)
                                         FORCE_VERT = Math.Min(FORCE_VERT, EFFlength)
                                         ' This uses ultimate facing strength and unfactored
