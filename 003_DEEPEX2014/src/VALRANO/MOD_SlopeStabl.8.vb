@@ -51,14 +51,14 @@ Partial Module MOD_SlopeStabl
                     stri = 1
                     If Mgeo > 0 Then Mgeo = Mgeo
                     Select Case SL.SUP_Type
-                        Case 0
+                        Case CONSTANTS_E.Reinforcement_Calc_Type.STRENGTH_NORMAL
                             ' tbFSG receives the allowable and tbFSALL the ultimate geotechnical
                             ' capacity; each force is capped by the matching capacity and divided
                             ' by spacing SP.S for a per-unit-width value.
                             M_Momentperunit = Math.Min(Math.Abs(SP.Fx(MyN)), tbFSG) / SP.S
-                        Case 1
+                        Case CONSTANTS_E.Reinforcement_Calc_Type.ALLOWABLE
                             M_Momentperunit = Math.Min(SP.PallSTR(MyN), tbFSG) / SP.S
-                        Case 2
+                        Case CONSTANTS_E.Reinforcement_Calc_Type.ULTIMATE_LRFD
                             M_Momentperunit = Math.Min(SP.PultSTR(MyN), tbFSALL) / SP.S
                     End Select
                     If M_Momentperunit > 0 Then
@@ -151,11 +151,11 @@ Partial Module MOD_SlopeStabl
                     n = 1
                     stri = -1
                     Select Case SL.SUP_Type
-                        Case 0
+                        Case CONSTANTS_E.Reinforcement_Calc_Type.STRENGTH_NORMAL
                             M_Momentperunit = SP.Fx(MyN) / SP.S
-                        Case 1
+                        Case CONSTANTS_E.Reinforcement_Calc_Type.ALLOWABLE
                             M_Momentperunit = SP.PallSTR(MyN) / SP.S
-                        Case 2
+                        Case CONSTANTS_E.Reinforcement_Calc_Type.ULTIMATE_LRFD
                             M_Momentperunit = SP.PultSTR(MyN) / SP.S
                     End Select
                 Case 2
@@ -185,11 +185,11 @@ Partial Module MOD_SlopeStabl
                     End If
                     n = 1
                     Select Case SL.SUP_Type
-                        Case 0
+                        Case CONSTANTS_E.Reinforcement_Calc_Type.STRENGTH_NORMAL
                             M_Momentperunit = SP.Fx(MyN) / SP.S
-                        Case 1
+                        Case CONSTANTS_E.Reinforcement_Calc_Type.ALLOWABLE
                             M_Momentperunit = SP.PallSTR(MyN) / SP.S
-                        Case 2
+                        Case CONSTANTS_E.Reinforcement_Calc_Type.ULTIMATE_LRFD
                             M_Momentperunit = SP.PultSTR(MyN) / SP.S
                     End Select
                 Case 3
@@ -217,11 +217,11 @@ Partial Module MOD_SlopeStabl
                     stri = -1
                     n = 1
                     Select Case SL.SUP_Type
-                        Case 0
+                        Case CONSTANTS_E.Reinforcement_Calc_Type.STRENGTH_NORMAL
                             M_Momentperunit = SP.Fx(MyN) / SP.S
-                        Case 1
+                        Case CONSTANTS_E.Reinforcement_Calc_Type.ALLOWABLE
                             M_Momentperunit = SP.PallSTR(MyN) / SP.S
-                        Case 2
+                        Case CONSTANTS_E.Reinforcement_Calc_Type.ULTIMATE_LRFD
                             M_Momentperunit = SP.PultSTR(MyN) / SP.S
                     End Select
                 Case 4
@@ -273,16 +273,16 @@ Partial Module MOD_SlopeStabl
 
 
                             Select Case SL.SUP_Type
-                                Case 0
+                                Case CONSTANTS_E.Reinforcement_Calc_Type.STRENGTH_NORMAL
                                     M_Momentperunit = SP.Fx(MyN)
                                     Dim LF_1 As Double = (rFx / SP.SoilReinfResults(MyN).sFu(0))
-                                Case 1
+                                Case CONSTANTS_E.Reinforcement_Calc_Type.ALLOWABLE
                                     M_Momentperunit = SP.PallSTR(MyN)
                                     ' Allowable case caps the structural allowable by pullout rFx
                                     ' over FS_GEO; the ultimate case caps by rFx directly.
                                     M_Momentperunit = Math.Min(M_Momentperunit, rFx / SP.FS_GEO(MyN))
 
-                                Case 2
+                                Case CONSTANTS_E.Reinforcement_Calc_Type.ULTIMATE_LRFD
                                     M_Momentperunit = SP.PultSTR(MyN)
                                     M_Momentperunit = Math.Min(M_Momentperunit, rFx)
                             End Select
