@@ -277,14 +277,14 @@ Partial Module MOD_DeepCalculator
         '
         If SPR.SoilType(MyN) = 1 Then
             Select Case ST.UndrainedAnalysis
-                Case 1
-                Case 2
+                Case UndrainedAnalysisCode.UndrainedAll
+                Case UndrainedAnalysisCode.Soil
                     If SPR.InitialUndrained(MyN) Then
                         'NOTE: SPR.Fr=0 then KP=1 and KA=1
                     End If
                 ' Soil type 1 in total-stress mode uses the total vertical stress for active and
                 ' passive only.
-                Case 3
+                Case UndrainedAnalysisCode.Undrained
                     sv = SVT
             End Select
         End If
