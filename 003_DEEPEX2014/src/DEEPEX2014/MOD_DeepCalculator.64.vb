@@ -43,12 +43,12 @@ Partial Module MOD_DeepCalculator
 
         If SPR.SoilType(MyN) = 1 Then
             Select Case ST.UndrainedAnalysis
-                Case 1
+                Case UndrainedAnalysisCode.UndrainedAll
                     'ok the purepy program will determine bounds
-                Case 2
+                Case UndrainedAnalysisCode.Soil
                     If SPR.InitialUndrained(MyN) = True Then
                     End If
-                Case 3
+                Case UndrainedAnalysisCode.Undrained
                     ' With soil type 1 and undrained mode 3, the total vertical stress SVT
                     ' replaces the effective stress sv1 in the pressure terms.
                     V4 = SVT
