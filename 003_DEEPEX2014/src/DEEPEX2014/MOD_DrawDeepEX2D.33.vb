@@ -101,7 +101,7 @@ Partial Module MOD_DrawDeepEX2D
                         ' The drainage option comes from the first stage (index 0) at index MyN.
                         ' Case 2 decides per soil through IsUndrained.
                         Select Case DS.Staging(0).S(MyN).UndrainedAnalysis
-                            Case 0
+                            Case UndrainedAnalysisCode.Drained
                                 mystring2 = "c'" + "= "
                                 SoilC = Soils(MyB.MyLayers(n).LayerIndx).c
                                 SoilFR = Soils(MyB.MyLayers(n).LayerIndx).FR
@@ -114,12 +114,12 @@ Partial Module MOD_DrawDeepEX2D
                                     myStr = ".cv"
                                 End If
                                 SoilDSsuffix(n) = " (DR.)"
-                            Case 1
+                            Case UndrainedAnalysisCode.UndrainedAll
                                 mystring2 = "Su" + mystring1 + "= "
                                 SoilC = Soils(MyB.MyLayers(n).LayerIndx).Su
                                 SoilFR = 0.0#
                                 SoilDSsuffix(n) = " (UND.)"
-                            Case 2
+                            Case UndrainedAnalysisCode.Soil
                                 mystring2 = "Su" + mystring1 + "= "
                                 SoilC = Soils(MyB.MyLayers(n).LayerIndx).Su
                                 If Soils(MyB.MyLayers(n).LayerIndx).IsUndrained Then
@@ -135,7 +135,7 @@ Partial Module MOD_DrawDeepEX2D
                                         myStr = ".cv"
                                     End If
                                 End If
-                            Case 3
+                            Case UndrainedAnalysisCode.Undrained
                                 mystring2 = "Su" + mystring1 + "= "
                                 SoilC = Soils(MyB.MyLayers(n).LayerIndx).Su
                                 ' Case 3 shows Su together with the friction angle FRu. It is also
