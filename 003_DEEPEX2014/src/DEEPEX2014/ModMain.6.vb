@@ -421,20 +421,20 @@ L0:
             If MySoils(MyB.MyLayers(L).LayerIndx).SoilType = 1 Then
 
                 Select Case DS.Staging(0).S(MyN).UndrainedAnalysis
-                    Case 0
+                    Case UndrainedAnalysisCode.Drained
                         MySL.c = MySoils(MyB.MyLayers(L).LayerIndx).c
                         MySL.FR = MySoils(MyB.MyLayers(L).LayerIndx).FR
-                    Case 1
+                    Case UndrainedAnalysisCode.UndrainedAll
                         MySL.FR = 0
                         MySL.c = MySoils(MyB.MyLayers(L).LayerIndx).Su
                         IsUndrained = True
-                    Case 2
+                    Case UndrainedAnalysisCode.Soil
                         If MySoils(MyB.MyLayers(L).LayerIndx).IsUndrained Then
                             MySL.FR = 0
                             MySL.c = MySoils(MyB.MyLayers(L).LayerIndx).Su
                             IsUndrained = True
                         End If
-                    Case 3
+                    Case UndrainedAnalysisCode.Undrained
                         MySL.FR = MySoils(MyB.MyLayers(L).LayerIndx).FRu
                         MySL.c = MySoils(MyB.MyLayers(L).LayerIndx).Su
 
@@ -512,17 +512,17 @@ L0:
                 ' The cohesion factor is chosen by the undrained mode of stage MyN (S(MyN)), the
                 ' same mode that chose the strengths above.
                 Select Case DS.Staging(0).S(MyN).UndrainedAnalysis
-                    Case 0
+                    Case UndrainedAnalysisCode.Drained
                         LF_FR = LF_c
-                    Case 1
+                    Case UndrainedAnalysisCode.UndrainedAll
                         LF_FR = LF_Su
-                    Case 2
+                    Case UndrainedAnalysisCode.Soil
                         If MySoils(MyB.MyLayers(L).LayerIndx).IsUndrained Then
                             LF_FR = LF_Su
                         Else
                             LF_FR = LF_c
                         End If
-                    Case 3
+                    Case UndrainedAnalysisCode.Undrained
                         LF_FR = LF_Su
                 End Select
                 MySL.FRu = Atan(Tan(MySL.FRu * PI / 180.0) / LF_Su) * 180.0 / PI
@@ -577,17 +577,17 @@ L0:
 
                 If MySoils(MyB.MyLayers(L).LayerIndx).SoilType = 1 Then
                     Select Case DS.Staging(0).S(MyN).UndrainedAnalysis
-                        Case 0
+                        Case UndrainedAnalysisCode.Drained
                             LF_FR = LF_c
-                        Case 1
+                        Case UndrainedAnalysisCode.UndrainedAll
                             LF_FR = LF_Su
-                        Case 2
+                        Case UndrainedAnalysisCode.Soil
                             If MySoils(MyB.MyLayers(L).LayerIndx).IsUndrained Then
                                 LF_FR = LF_Su
                             Else
                                 LF_FR = LF_c
                             End If
-                        Case 3
+                        Case UndrainedAnalysisCode.Undrained
                             LF_FR = LF_Su
                     End Select
                     MySL.FRu = Atan(Tan(MySL.FRu * PI / 180.0) / LF_Su) * 180.0 / PI
@@ -654,18 +654,18 @@ L0:
             If MySoils(MyB.MyLayers(L).LayerIndx).SoilType = 1 Then
 
                 Select Case MyST.UndrainedAnalysis
-                    Case 0
+                    Case UndrainedAnalysisCode.Drained
                         MySL.c = MySoils(MyB.MyLayers(L).LayerIndx).c
                         MySL.FR = MySoils(MyB.MyLayers(L).LayerIndx).FR
-                    Case 1
+                    Case UndrainedAnalysisCode.UndrainedAll
                         MySL.FR = 0
                         MySL.c = MySoils(MyB.MyLayers(L).LayerIndx).Su
-                    Case 2
+                    Case UndrainedAnalysisCode.Soil
                         If MySoils(MyB.MyLayers(L).LayerIndx).IsUndrained Then
                             MySL.FR = 0
                             MySL.c = MySoils(MyB.MyLayers(L).LayerIndx).Su
                         End If
-                    Case 3
+                    Case UndrainedAnalysisCode.Undrained
                         MySL.FR = MySoils(MyB.MyLayers(L).LayerIndx).FRu
                         MySL.c = MySoils(MyB.MyLayers(L).LayerIndx).Su
 
@@ -706,17 +706,17 @@ L0:
 
             If MySoils(MyB.MyLayers(L).LayerIndx).SoilType = 1 Then
                 Select Case MyST.UndrainedAnalysis
-                    Case 0
+                    Case UndrainedAnalysisCode.Drained
                         LF_FR = LF_c
-                    Case 1
+                    Case UndrainedAnalysisCode.UndrainedAll
                         LF_FR = LF_Su
-                    Case 2
+                    Case UndrainedAnalysisCode.Soil
                         If MySoils(MyB.MyLayers(L).LayerIndx).IsUndrained Then
                             LF_FR = LF_Su
                         Else
                             LF_FR = LF_c
                         End If
-                    Case 3
+                    Case UndrainedAnalysisCode.Undrained
                         LF_FR = LF_Su
                 End Select
                 MySL.FRu = Atan(Tan(MySL.FRu * PI / 180.0) / LF_Su) * 180.0 / PI
@@ -750,17 +750,17 @@ L0:
 
                 If MySoils(MyB.MyLayers(L).LayerIndx).SoilType = 1 Then
                     Select Case MyST.UndrainedAnalysis
-                        Case 0
+                        Case UndrainedAnalysisCode.Drained
                             LF_FR = LF_c
-                        Case 1
+                        Case UndrainedAnalysisCode.UndrainedAll
                             LF_FR = LF_Su
-                        Case 2
+                        Case UndrainedAnalysisCode.Soil
                             If MySoils(MyB.MyLayers(L).LayerIndx).IsUndrained Then
                                 LF_FR = LF_Su
                             Else
                                 LF_FR = LF_c
                             End If
-                        Case 3
+                        Case UndrainedAnalysisCode.Undrained
                             LF_FR = LF_Su
                     End Select
                     MySL.FRu = Atan(Tan(MySL.FRu * PI / 180.0) / LF_Su) * 180.0 / PI
