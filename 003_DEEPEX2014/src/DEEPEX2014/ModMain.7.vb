@@ -32,21 +32,21 @@ Partial Module ModMain
         ' soil. 2 does this only for soils flagged IsUndrained. 3 pairs FRu with Su.
         If (MySoil.SoilType = 1) Then
             Select Case DS.Staging(0).S(MyN).UndrainedAnalysis
-                Case 0
+                Case UndrainedAnalysisCode.Drained
                     ReturnVal.c = MySoil.c
                     ReturnVal.FR = MySoil.FR
-                Case 1
+                Case UndrainedAnalysisCode.UndrainedAll
                     ReturnVal.FR = 0
                     ReturnVal.c = MySoil.Su
                     UseDrained = True
-                Case 2
+                Case UndrainedAnalysisCode.Soil
                     If (MySoil.IsUndrained) Then
                         ReturnVal.FR = 0
                         ReturnVal.c = MySoil.Su
                         UseDrained = True
                     End If
 
-                Case 3
+                Case UndrainedAnalysisCode.Undrained
                     ReturnVal.FR = MySoil.FRu
                     ReturnVal.c = MySoil.Su
             End Select
@@ -108,17 +108,17 @@ Partial Module ModMain
         End If
         If (MySoil.SoilType = 1) Then
             Select Case DS.Staging(0).S(MyN).UndrainedAnalysis
-                Case 0
+                Case UndrainedAnalysisCode.Drained
                     Coh_Code = C_Code
-                Case 1
+                Case UndrainedAnalysisCode.UndrainedAll
                     Coh_Code = Su_Code
-                Case 2
+                Case UndrainedAnalysisCode.Soil
                     If (MySoil.IsUndrained) Then
                         Coh_Code = Su_Code
                     Else
                         Coh_Code = C_Code
                     End If
-                Case 3
+                Case UndrainedAnalysisCode.Undrained
                     Coh_Code = Su_Code
             End Select
             ' Factors act on tan(phi), not on the angle: phi_d = atan(tan(phi) / F). For example,
@@ -170,17 +170,17 @@ Partial Module ModMain
 
             If (MySoil.SoilType = 1) Then
                 Select Case DS.Staging(0).S(MyN).UndrainedAnalysis
-                    Case 0
+                    Case UndrainedAnalysisCode.Drained
                         Coh_Code = C_Code
-                    Case 1
+                    Case UndrainedAnalysisCode.UndrainedAll
                         Coh_Code = Su_Code
-                    Case 2
+                    Case UndrainedAnalysisCode.Soil
                         If (MySoil.IsUndrained) Then
                             Coh_Code = Su_Code
                         Else
                             Coh_Code = C_Code
                         End If
-                    Case 3
+                    Case UndrainedAnalysisCode.Undrained
                         Coh_Code = Su_Code
                 End Select
 
@@ -245,17 +245,17 @@ Partial Module ModMain
 
         If (MyVAL.SoilType = 1) Then
             Select Case MyST.UndrainedAnalysis
-                Case 0
+                Case UndrainedAnalysisCode.Drained
                     Coh_Code = C_Code
-                Case 1
+                Case UndrainedAnalysisCode.UndrainedAll
                     Coh_Code = Su_Code
-                Case 2
+                Case UndrainedAnalysisCode.Soil
                     If (MyVAL.IsUndrained) Then
                         Coh_Code = Su_Code
                     Else
                         Coh_Code = C_Code
                     End If
-                Case 3
+                Case UndrainedAnalysisCode.Undrained
                     Coh_Code = Su_Code
             End Select
             MyVAL.FRu = Math.Atan(Math.Tan(MyVAL.FRu * Math.PI / 180) / Su_Code) * 180 / Math.PI
@@ -286,17 +286,17 @@ Partial Module ModMain
 
             If (MyVAL.SoilType = 1) Then
                 Select Case MyST.UndrainedAnalysis
-                    Case 0
+                    Case UndrainedAnalysisCode.Drained
                         Coh_Code = C_Code
-                    Case 1
+                    Case UndrainedAnalysisCode.UndrainedAll
                         Coh_Code = Su_Code
-                    Case 2
+                    Case UndrainedAnalysisCode.Soil
                         If (MyVAL.IsUndrained) Then
                             Coh_Code = Su_Code
                         Else
                             Coh_Code = C_Code
                         End If
-                    Case 3
+                    Case UndrainedAnalysisCode.Undrained
                         Coh_Code = Su_Code
                 End Select
                 MyVAL.FRu = Math.Atan(Math.Tan(MyVAL.FRu * Math.PI / 180) / Su_Code) * 180 / Math.PI
@@ -379,16 +379,16 @@ Partial Module ModMain
             SVE_Depth = MOD_DeepCalculator.SVE(Slabs, CurrentN_, X, Z, WaterEL, WaterU, MyB, True, DS.ProjectInfo.UnitSystem, MySoils, DS, False, DS.UseCustomLineMode, tempUserCode, False, P3)
             If (MySoil.SoilType = 1) Then
                 Select Case MyST.UndrainedAnalysis
-                    Case 0
+                    Case UndrainedAnalysisCode.Drained
                         ReturnVAL = MySoil.c
-                    Case 1
+                    Case UndrainedAnalysisCode.UndrainedAll
                         ' Su grows with effective stress, is capped at Su and floored at 0. For
                         ' example, SuStart 20 plus slope 0.25 times SVE 100 over ConvC 1 gives 45,
                         ' which a Su of 40 caps to 40.
                         ReturnVAL = MySoil.SuStart + MySoil.fClaySVEslope * SVE_Depth / DS.ProjectInfo.ConvC
                         ReturnVAL = Math.Min(ReturnVAL, MySoil.Su)
                         ReturnVAL = Math.Max(ReturnVAL, 0)
-                    Case 2
+                    Case UndrainedAnalysisCode.Soil
                         If (MySoils(MyB.MyLayers(Layer).LayerIndx).IsUndrained) Then
                             ReturnVAL = MySoil.SuStart + MySoil.fClaySVEslope * SVE_Depth / DS.ProjectInfo.ConvC
                             ReturnVAL = Math.Min(ReturnVAL, MySoil.Su)
@@ -415,11 +415,11 @@ Partial Module ModMain
         Temp_Coh_Code = 1
         If (MySoils(MyB.MyLayers(Layer).LayerIndx).SoilType = 1) Then
             Select Case MyST.UndrainedAnalysis
-                Case 0
+                Case UndrainedAnalysisCode.Drained
                     Temp_Coh_Code = Temp_C_Code
-                Case 1
+                Case UndrainedAnalysisCode.UndrainedAll
                     Temp_Coh_Code = Temp_Su_Code
-                Case 2
+                Case UndrainedAnalysisCode.Soil
                     If (MySoil.IsUndrained) Then
                         Temp_Coh_Code = Temp_Su_Code
                     End If
@@ -439,11 +439,11 @@ Partial Module ModMain
 
             If (MySoil.SoilType = 1) Then
                 Select Case MyST.UndrainedAnalysis
-                    Case 0
+                    Case UndrainedAnalysisCode.Drained
                         Temp_Coh_Code = Temp_C_Code
-                    Case 1
+                    Case UndrainedAnalysisCode.UndrainedAll
                         Temp_Coh_Code = Temp_Su_Code
-                    Case 2
+                    Case UndrainedAnalysisCode.Soil
                         If (MySoil.IsUndrained) Then
                             Temp_Coh_Code = Temp_Su_Code
                         End If
