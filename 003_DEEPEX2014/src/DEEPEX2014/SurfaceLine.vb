@@ -296,16 +296,16 @@ there:
                     ' hidden. Mode 1 shows all as undrained with phi 0 and c hidden. Mode 2
                     ' follows each soil's IsUndrained flag.
                     Select Case DS.Staging(0).S(MyN).UndrainedAnalysis
-                        Case 0
+                        Case UndrainedAnalysisCode.Drained
                             sub_str = " (DR.)"
                             cphi = Math.Round(Soils(ii).FR, 1)
                             ceu = "-"
-                        Case 1
+                        Case UndrainedAnalysisCode.UndrainedAll
                             sub_str = " (UND.)"
                             cphi = 0
                             cc = "-"
                             bUndraindBase = True
-                        Case 2 'unloading
+                        Case UndrainedAnalysisCode.Soil 'unloading
                             If Soils(ii).IsUndrained Then
                                 cphi = 0
                                 sub_str = " (UND.)"
