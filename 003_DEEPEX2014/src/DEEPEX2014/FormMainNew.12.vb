@@ -67,7 +67,7 @@ Partial Public Class FormMainNew
 
                     Select Case SEL_T
 
-                        Case 1 'foundation moving
+                        Case SEL_ITEM_FOOTING 'foundation moving
                             Project3D.Footings(SEL_i).x = Xcur
                             ' Surface footings do not take Zcur. Every other footing gets the same
                             ' level in every stage.
@@ -80,7 +80,7 @@ Partial Public Class FormMainNew
                             End If
                             bb = True
 
-                        Case 2 'Soil surface change (left)
+                        Case SEL_ITEM_LEFT_POINT 'Soil surface change (left)
                             ' Only inner points may move sideways. They must stay between their
                             ' neighbours, so the surface X values stay in order. For example, with
                             ' neighbours at 2 and 5, Xcur = 6 exits the Select and leaves the
@@ -105,7 +105,7 @@ Partial Public Class FormMainNew
                             AdjustSurfaceLoads(ds, Project3D)
 
                             bb = True
-                        Case 3
+                        Case SEL_ITEM_RIGHT_POINT
 
                             If SEL_i > 0 And SEL_i < ds.Staging(0).S(stage_idx).SurfaceR.GetUpperBound(0) Then
                                 If Xcur < ds.Staging(0).S(stage_idx).SurfaceR(SEL_i - 1).X Or Xcur > ds.Staging(0).S(stage_idx).SurfaceR(SEL_i + 1).X Then Exit Select
@@ -135,7 +135,7 @@ Partial Public Class FormMainNew
 
                             bb = True
 
-                        Case 4 'support moving
+                        Case SEL_ITEM_SUPPORT 'support moving
                             ' dhZ is measured from the drag start, Object_Z. SEL_j 0 moves the
                             ' whole support by this offset, while SEL_j 1 places the head at Zcur.
                             dhZ = Zcur - Object_Z
@@ -270,7 +270,7 @@ Partial Public Class FormMainNew
                                 SEL_j = -1
 
                             End If
-                        Case 5
+                        Case SEL_ITEM_LINELOAD
                             If Not ds.LineLoads(SEL_i).IsOnWall Then
                                 ' An off-wall line load's X is only taken if the cursor is outside
                                 ' the wall body. Its Z is still updated.
@@ -302,7 +302,7 @@ Partial Public Class FormMainNew
                             AdjustSurfaceLoads(ds, Project3D)
 
                             bb = True
-                        Case 6
+                        Case SEL_ITEM_SURFACELOAD
 
                             If ds.Surcharges(SEL_i).IsOnWall Then
                                 Select Case ds.Surcharges(SEL_i).WallIndex
@@ -401,7 +401,7 @@ Partial Public Class FormMainNew
                             AdjustSurfaceLoads(ds, Project3D)
 
                             bb = True
-                        Case 7
+                        Case SEL_ITEM_GROUNDWATER
                             If SEL_j < 0 Then
                                 If SEL_i = 0 Then
                                     ds.Water(SEL_i, stage_idx).Z = Zcur
@@ -444,11 +444,11 @@ Partial Public Class FormMainNew
                                     ds.Staging(i).S(stage_idx).Water.Type = 2
                                 Next
                             End If
-                        Case 8
+                        Case SEL_ITEM_BORING
                             ' Moving a boring does not set bb, so linked sections are not
                             ' re-examined for it.
                             Project3D.Borings(ds.BoringIndex).X = Xcur
-                        Case 9
+                        Case SEL_ITEM_MOMENT
                             Select Case ds.MomentLoads(SEL_i).WallIndex
                                 Case 0
                                     MaxWallPressureY = ds.ReturnActiveWallTop(ds.Staging(0).MyWall, stage_idx, 0, True)
@@ -462,7 +462,7 @@ Partial Public Class FormMainNew
                             ' re-examined anyway.
                             If Zcur <= MaxWallPressureY And Zcur >= MinWallPressureY Then ds.MomentLoads(SEL_i).Z = Zcur
                             bb = True
-                        Case 10
+                        Case SEL_ITEM_PRESCRIBED
 
                             Select Case ds.PrescribedLoads(SEL_i).WallIndex
                                 Case 0
