@@ -498,13 +498,13 @@ Partial Public Class FormMainNew
         Else
             If Object_Dragging Then
                 Select Case SEL_T
-                    Case 12
+                    Case SEL_ITEM_LEFTSURFACE
                         ' A backup of the project and its linked sections is taken before the edit
                         ' is written. Undo then returns to the state before the drag.
                         MyBackUp.BackUpProject(Project3D, 1, DesignSection.ListOfLinkedDS(Project3D.DesignSections, DSpar))
                         tempSurfaceLine.PassToDpoints(ds.Staging(0).S(stage_idx).SurfaceL)
                         bb = True
-                    Case 13
+                    Case SEL_ITEM_RIGHTSURFACE
                         MyBackUp.BackUpProject(Project3D, 1, DesignSection.ListOfLinkedDS(Project3D.DesignSections, DSpar))
                         If ds.GetNumberOfWalls = 0 Then
                             tempSurfaceLine.PassToDpoints(ds.Staging(0).S(stage_idx).SurfaceR)
@@ -522,13 +522,13 @@ Partial Public Class FormMainNew
                             End If
                         End If
                         bb = True
-                    Case 14
+                    Case SEL_ITEM_CENTERSURFACE
                         MyBackUp.BackUpProject(Project3D, 1, DesignSection.ListOfLinkedDS(Project3D.DesignSections, DSpar))
                         ' The right surface and the left surface of StagesR are kept identical.
                         tempSurfaceLine.PassToDpoints(ds.Staging(0).S(stage_idx).SurfaceR)
                         tempSurfaceLine.PassToDpoints(ds.StagesR(stage_idx).SurfaceL)
                         bb = True
-                    Case 7
+                    Case SEL_ITEM_GROUNDWATER
                         MyBackUp.BackUpProject(Project3D, 1, DesignSection.ListOfLinkedDS(Project3D.DesignSections, DSpar))
                         If ds.Water(0, stage_idx).UseCustomSurface Then
                             tempSurfaceLine.Copy(tempSurfaceLine, ds.Water(0, stage_idx).CustomSurface)
