@@ -57,7 +57,7 @@ Public Class SoilPressureAxisAndBoringTableTests
         Dim S = P3.Soils(B.MyLayers(1).LayerIndx)
         S.SoilType = MODsoils.soilTypes.Cohesive
         S.Name = "A rather long name for a soil layer"
-        DS.Staging(0).S(0).UndrainedAnalysis = 0
+        DS.Staging(0).S(0).UndrainedAnalysis = MOD_DeepCalculator.UndrainedAnalysisCode.Drained
         Dim GS As New MODgraphs.GraphSetting With {.ScaleX = 10, .ScaleY = 10, .Ymax = 10, .Ymin = -30, .ReverseY = True}
         Dim W As Integer
         Using bmp As New Bitmap(400, 400), g = Graphics.FromImage(bmp), f As New Font("Arial", 12), fc As New Font("Arial", 4)
