@@ -2,7 +2,8 @@ Imports System.Reflection
 Imports DEEPEX2014
 
 ''' <summary>
-''' The cost form's dewatering entry and positive-number check, and the CPT form's log name.
+''' The cost form's dewatering entry and positive-number check, the CPT form's log name, and the
+''' crews form's refusal of a non-numeric area.
 ''' </summary>
 Public Class CostCptAndCrewFormTests
     Private Const BF As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
