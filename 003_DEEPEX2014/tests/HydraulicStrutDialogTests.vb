@@ -1,8 +1,9 @@
 Imports DEEPEX2014
 
 ''' <summary>
-''' The strut capacity envelope dialog and the inclinometer moment list, each opened as its caller
-''' opens it on a new project made by the program's start (FormHandlersTests).
+''' The strut capacity envelope dialog, the inclinometer moment list and the hydraulic strut editor's
+''' length box, each opened as its caller opens it on a new project made by the program's start
+''' (FormHandlersTests).
 ''' </summary>
 Public Class HydraulicStrutDialogTests
 
