@@ -2,8 +2,9 @@ Imports System.Reflection
 Imports DEEPEX2014
 
 ''' <summary>
-''' The footing that a deleted grid row stands for, and the roll sizes and weight that the geogrid
-''' catalogue passes on, each run on plain input through the program's own forms.
+''' The footing that a deleted grid row stands for, the roll sizes and weight that the geogrid
+''' catalogue passes on, and the stored time of an HDPE material's elasticity point when a number is
+''' typed into its time cell, each run on plain input through the program's own forms.
 ''' </summary>
 Public Class FootingGridAndGeogridTests
     Private Const BF As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
