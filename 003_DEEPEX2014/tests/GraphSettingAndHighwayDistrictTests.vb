@@ -2,7 +2,8 @@ Imports DEEPEX2014
 
 ''' <summary>
 ''' The graph settings dialog that crashed on OK with a non-numeric pen width, strut positions
-''' listed twice, a form title lost to unescaped XML and two swapped highway districts.
+''' listed twice, a form title lost to unescaped XML, two swapped highway districts and the anchor
+''' pick that gave Nothing when no anchor is in view.
 ''' </summary>
 Public Class GraphSettingAndHighwayDistrictTests
 
