@@ -1,8 +1,9 @@
 Imports DEEPEX2014
 
 ''' <summary>
-''' The soil code import reads the last row, a standard deviation just below zero is refused, and
-''' the stage time form leaves stage 0 alone when it opens on a later stage.
+''' The soil code import reads the last row, a standard deviation just below zero is refused, the
+''' stage time form leaves stage 0 alone when it opens on a later stage, and the soil nail table
+''' shows the grouted length again when a negative one is entered.
 ''' </summary>
 Public Class SoilCodeAndStageTimeTests
 
