@@ -1,8 +1,9 @@
 Imports DEEPEX2014
 
 ''' <summary>
-''' A new timber material, the strut transition's OK with an empty box and the struts' delete with
-''' no strut selected, each on its form opened as its caller opens it on a new project.
+''' A new timber material, the strut transition's OK with an empty box, the struts' delete with no
+''' strut selected and their area edit after a calculation, each on its form opened as its caller
+''' opens it on a new project.
 ''' </summary>
 Public Class TimberAndStrutDialogTests
 
