@@ -2,7 +2,7 @@ Imports DEEPEX2014
 
 ''' <summary>
 ''' Finite-element pieces: the stage surface's added vertex and its below-test, the footing slab's
-''' ties to the soil and the pile's contact nodes.
+''' ties to the soil and the pile's contact nodes; and the 3D point loads dialog's Delete.
 ''' </summary>
 Public Class FESurfaceAndContactTests
 
