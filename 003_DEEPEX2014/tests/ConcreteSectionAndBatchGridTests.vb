@@ -3,8 +3,9 @@ Imports System.Windows.Forms
 Imports DEEPEX2014
 
 ''' <summary>
-''' Circular concrete sections, plain concrete under moment alone, the batch result comparison grid
-''' and the basement walls of the plan view.
+''' Circular concrete sections, plain concrete under moment alone, the batch result comparison grid,
+''' the basement walls of the plan view, and a slab's positive axial load checked against its
+''' factored capacity.
 ''' </summary>
 Public Class ConcreteSectionAndBatchGridTests
 
