@@ -3,8 +3,8 @@ Imports System.Text.RegularExpressions
 Imports DEEPEX2014
 
 ''' <summary>
-''' The IFC export (BIM > Export IFC file): the file of a new project, and a strut connection's
-''' cover plate.
+''' The IFC export (BIM > Export IFC file): the file of a new project, a strut connection's cover
+''' plate, and the property set that an SPTC wall's steel type names.
 ''' </summary>
 Public Class IfcProjectFileAndCoverPlateTests
 
