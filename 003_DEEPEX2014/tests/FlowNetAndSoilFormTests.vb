@@ -3,7 +3,7 @@ Imports DEEPEX2014
 
 ''' <summary>
 ''' Ground water heads of the flow net, the clone boreholes of a planar stratigraphy and the soil
-''' form's unit-weight slider.
+''' form's unit-weight and Nspt sliders.
 ''' </summary>
 Public Class FlowNetAndSoilFormTests
     Private Const BF As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
