@@ -280,7 +280,7 @@ Partial Module MOD_HydraulicStruts
             MyGRP.AddPath(MyGRPP, True)
 
             ' Both outlines are already in MyGRP. Fills go first, with the hatch over the cylinder
-            ' fill when JackType = 1, and outlines go last so no fill covers an edge.
+            ' fill of a JackType_Mechanical jack, and outlines go last so no fill covers an edge.
             g.FillPath(MyBR, MyGRP1)
             If JackType = JackType_Mechanical Then
                 Dim hb As New HatchBrush(HatchStyle.LightUpwardDiagonal, Color.LightGray, Color.Gray)
