@@ -121,8 +121,8 @@ Namespace DEEPEX2014
                     ' therefore L minus Lhydraulics, and the jack spring is Lhydraulics long.
                     Lsteel = L - Lhydraulics
                     Esel = Efluid
-                    ' A solid-shaft jack (type 1) keeps the steel over the full length and gives
-                    ' the jack element the steel modulus instead of Efluid.
+                    ' A solid-shaft jack, JackType_Mechanical, keeps the steel over the full length
+                    ' and gives the jack element the steel modulus instead of Efluid.
                     If JackType = JackType_Mechanical Then
                         Lsteel = L
                         Esel = Esteel
