@@ -314,7 +314,6 @@ Public Class FRM_Geogrids
                 Msg = "This action will erase this section." & vbCrLf
                 Msg = Msg & "Would you like to proceed?"
                 MsgSel = MsgBox(Msg, MsgBoxStyle.YesNo, "WARNING: DELETE SECTION?")
-                ' 6 is the Yes result of MsgBox.
                 If MsgSel <> MsgBoxResult.Yes Then
                     Exit Sub
                 End If
