@@ -361,7 +361,6 @@ Public Class FRM_BearingPlates
             Title = "WARNING: DELETE PLATE?"   ' Define title.
 
             response = MsgBox(msg, style, Title)
-            ' 6 is the Yes result of MsgBox.
             If response <> MsgBoxResult.Yes Then Exit Sub
 
             If kSize = 0 Then
