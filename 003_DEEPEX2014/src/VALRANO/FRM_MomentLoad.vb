@@ -236,8 +236,7 @@ Public Class FRM_MomentLoad
                     Beep()
                     yn = MsgBox(msg, MsgBoxStyle.OkCancel, MyProgName & ": " & "WARNING")
                 End If
-                ' 1 is the OK result. With Cancel, GetValues stays False and the form still hides,
-                ' so nothing is saved.
+                ' With Cancel, GetValues stays False and the form still hides, so nothing is saved.
                 If yn = MsgBoxResult.Ok Then
                     GetValues = True
                     ' Clears the calculated flags for the section and for its current stage.
