@@ -335,8 +335,7 @@ Partial Public Class FRM_SoilNail
                 MyString += "Do you want to proceed?"
                 DRet = MsgBox(MyString, MsgBoxStyle.OkCancel, MyProgName & ": WARNING")
             End If
-            ' A return value of 1 is OK. On Cancel, GetValues stays False and no edits are
-            ' applied.
+            ' On Cancel, GetValues stays False and no edits are applied.
             If DRet = MsgBoxResult.Ok Then
                 GetValues = True
                 P3.DesignSections(nSectionCur).IsCalculated = False
