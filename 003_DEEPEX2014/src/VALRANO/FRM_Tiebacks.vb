@@ -474,8 +474,8 @@ Partial Public Class FRM_Tiebacks
 
                 Dim response As Integer
                 response = MsgBox(Msg, MsgBoxStyle.OkCancel, MyProgName & ": Unreasonable densification factor")
-                ' 1 is the OK result, which keeps the value. Cancel throws, which cancels
-                ' validation and shows the message on the control.
+                ' OK keeps the value. Cancel throws, which cancels validation and shows the
+                ' message on the control.
                 If response = MsgBoxResult.Ok Then
                 Else
                     Throw (New Exception(Msg))
