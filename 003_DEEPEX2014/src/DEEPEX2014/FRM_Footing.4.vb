@@ -268,7 +268,6 @@ Partial Class FRM_Footing
     Private Sub TXT_Ctop_XX_Validating(sender As Object, e As CancelEventArgs) Handles TXT_Ctop_XX.Validating
         Try
             ValidateNumber(sender)
-            Dim d As Double = CDbl(sender.Text)
             Dim v As Double = CDbl(sender.Text)
             tempFT.PreferredReinforcements.RTOPxx.C = v
         Catch ex As Exception
@@ -279,7 +278,6 @@ Partial Class FRM_Footing
     Private Sub TXT_Cbot_XX_Validating(sender As Object, e As CancelEventArgs) Handles TXT_CBot_XX.Validating
         Try
             ValidateNumber(sender)
-            Dim d As Double = CDbl(sender.Text)
             Dim v As Double = CDbl(sender.Text)
             tempFT.PreferredReinforcements.RBOTxx.C = v
         Catch ex As Exception
@@ -290,7 +288,6 @@ Partial Class FRM_Footing
     Private Sub TXT_CtopYY_Validating(sender As Object, e As CancelEventArgs) Handles TXT_Ctop_yy.Validating
         Try
             ValidateNumber(sender)
-            Dim d As Double = CDbl(sender.Text)
             Dim v As Double = CDbl(sender.Text)
             tempFT.PreferredReinforcements.RTOPyy.C = v
         Catch ex As Exception
@@ -301,7 +298,6 @@ Partial Class FRM_Footing
     Private Sub TXT_Cbot_YY_Validating(sender As Object, e As CancelEventArgs) Handles TXT_Cbot_YY.Validating
         Try
             ValidateNumber(sender)
-            Dim d As Double = CDbl(sender.Text)
             Dim v As Double = CDbl(sender.Text)
             tempFT.PreferredReinforcements.RBOTyy.C = v
         Catch ex As Exception
@@ -334,7 +330,6 @@ Partial Class FRM_Footing
     Private Sub TXT_RTOP_S_XX_Validating(sender As Object, e As CancelEventArgs) Handles TXT_RTOP_S_xx.Validating
         Try
             ValidateNumber(sender)
-            Dim d As Double = CDbl(sender.Text)
             Dim v As Double = CDbl(sender.Text)
             tempFT.PreferredReinforcements.RTOPxx.Space = v
         Catch ex As Exception
@@ -346,7 +341,6 @@ Partial Class FRM_Footing
     Private Sub TXT_RBOT_S_XX_Validating(sender As Object, e As CancelEventArgs) Handles TXT_RBOT_S_xx.Validating
         Try
             ValidateNumber(sender)
-            Dim d As Double = CDbl(sender.Text)
             Dim v As Double = CDbl(sender.Text)
             tempFT.PreferredReinforcements.RBOTxx.Space = v
         Catch ex As Exception
@@ -358,7 +352,6 @@ Partial Class FRM_Footing
     Private Sub TXT_Rtop_S_YY_Validating(sender As Object, e As CancelEventArgs) Handles TXT_RTOP_S_yy.Validating
         Try
             ValidateNumber(sender)
-            Dim d As Double = CDbl(sender.Text)
             Dim v As Double = CDbl(sender.Text)
             tempFT.PreferredReinforcements.RTOPyy.Space = v
         Catch ex As Exception
@@ -370,7 +363,6 @@ Partial Class FRM_Footing
     Private Sub TXT_Rbot_S_YY_Validating(sender As Object, e As CancelEventArgs) Handles TXT_RBOT_S_yy.Validating
         Try
             ValidateNumber(sender)
-            Dim d As Double = CDbl(sender.Text)
             Dim v As Double = CDbl(sender.Text)
             tempFT.PreferredReinforcements.RBOTyy.Space = v
         Catch ex As Exception
