@@ -153,14 +153,14 @@ Namespace DEEPEX2014
         ''' </summary>
         Public Function withinperimeteR(ByVal xo As Double, ByVal yo As Double) As Boolean
             Dim num = 0
-            Dim xRef = xmax + Math.Abs(0.17 * xmax)
-            If xRef = 0 Then xRef = 1
-            Dim yRef = ymax + Math.Abs(0.063 * ymax)
-            If yRef = 0 Then yRef = 1
+            Dim xlarge = xmax + Math.Abs(0.17 * xmax)
+            If xlarge = 0 Then xlarge = 1
+            Dim ylarge = ymax + Math.Abs(0.063 * ymax)
+            If ylarge = 0 Then ylarge = 1
             ' Only consecutive points form edges, so the closing edge is tested only if the last
             ' point repeats the first.
             For j = 0 To x.Count - 2
-                Dim test = SegmentsIntersecting(New MeshSegment(New MeshNode(0, x(j), y(j), 0), New MeshNode(0, x(j + 1), y(j + 1), 0)), New MeshSegment(New MeshNode(0, xRef, yRef, 0), New MeshNode(0, xo, yo, 0)))
+                Dim test = SegmentsIntersecting(New MeshSegment(New MeshNode(0, x(j), y(j), 0), New MeshNode(0, x(j + 1), y(j + 1), 0)), New MeshSegment(New MeshNode(0, xlarge, ylarge, 0), New MeshNode(0, xo, yo, 0)))
                 ' A point lying on an edge counts as inside at once. Where the ray only passes
                 ' through a vertex, that vertex is taken as lying on the non-positive side of the
                 ' ray, and an edge along the ray is not counted.
@@ -169,7 +169,7 @@ Namespace DEEPEX2014
                 ElseIf test(0) = 2 Then
                     If test.Length = 1 OrElse test(1) = 1 Then Return True
                     Dim k As Integer = If(test(2) = 1, j + 1, j)
-                    If (xo - xRef) * (y(k) - yRef) - (yo - yRef) * (x(k) - xRef) > 0 Then num += 1
+                    If (xo - xlarge) * (y(k) - ylarge) - (yo - ylarge) * (x(k) - xlarge) > 0 Then num += 1
                 ElseIf test(0) = 3 Then
                     num += 1
                 End If
