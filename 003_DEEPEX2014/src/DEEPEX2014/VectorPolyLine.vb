@@ -160,17 +160,17 @@ Namespace DEEPEX2014
             ' Only consecutive points form edges, so the closing edge is tested only if the last
             ' point repeats the first.
             For j = 0 To x.Count - 2
-                Dim test = SegmentsIntersecting(New MeshSegment(New MeshNode(0, x(j), y(j), 0), New MeshNode(0, x(j + 1), y(j + 1), 0)), New MeshSegment(New MeshNode(0, xlarge, ylarge, 0), New MeshNode(0, xo, yo, 0)))
+                Dim intersection = SegmentsIntersecting(New MeshSegment(New MeshNode(0, x(j), y(j), 0), New MeshNode(0, x(j + 1), y(j + 1), 0)), New MeshSegment(New MeshNode(0, xlarge, ylarge, 0), New MeshNode(0, xo, yo, 0)))
                 ' A point lying on an edge counts as inside at once. Where the ray only passes
                 ' through a vertex, that vertex is taken as lying on the non-positive side of the
                 ' ray, and an edge along the ray is not counted.
-                If test(0) = 1 Then
+                If intersection(0) = 1 Then
                     If xo >= Math.Min(x(j), x(j + 1)) And xo <= Math.Max(x(j), x(j + 1)) And yo >= Math.Min(y(j), y(j + 1)) And yo <= Math.Max(y(j), y(j + 1)) Then Return True
-                ElseIf test(0) = 2 Then
-                    If test.Length = 1 OrElse test(1) = 1 Then Return True
-                    Dim k As Integer = If(test(2) = 1, j + 1, j)
+                ElseIf intersection(0) = 2 Then
+                    If intersection.Length = 1 OrElse intersection(1) = 1 Then Return True
+                    Dim k As Integer = If(intersection(2) = 1, j + 1, j)
                     If (xo - xlarge) * (y(k) - ylarge) - (yo - ylarge) * (x(k) - xlarge) > 0 Then num += 1
-                ElseIf test(0) = 3 Then
+                ElseIf intersection(0) = 3 Then
                     num += 1
                 End If
             Next
