@@ -15,8 +15,10 @@ Public Class TunnelAndUtilityDialogTests
             New MOD_Tunnels.TunnelSection(False) With {.SHAPE_TYPE = MOD_Tunnels.TunnelSection.SHAPE_HORSESHOE, .Name = "T", .b = 6, .H = 4, .r = 0}}
         FormHandlersTests.OpenDialog("FRM_TunnelSec",
             Sub(f)
-                ' the render timer is never stopped by the form and would tick on after it closes
-                CType(FormHandlersTests.M(f, "RenderTimer"), Timer).Stop()
+                ' the render timer is never stopped by the form and would tick on after it closes; one tick draws the lining along the flat roof
+                Dim render = CType(FormHandlersTests.M(f, "RenderTimer"), Timer)
+                render.Stop()
+                f.GetType.GetMethod("RenderTimer_Tick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {render, EventArgs.Empty})
                 FormHandlersTests.Click(FormHandlersTests.M(f, "BTNOk"))
             End Sub, L, -1)
         For Each n In L(0).GenericSection.ControlableSegmentsEx(0).actualsegment.n

@@ -321,8 +321,15 @@ Public Class CADwindowTunnel
                 myline2.getParallelLines(th, m21, m22)
                 ' Interior nodes take the intersection of the offset lines of the two neighbouring
                 ' pieces, which gives a mitred corner so the band keeps its width around bends.
-                m11.getIntersection(m21, x1(i), y1(i))
-                m12.getIntersection(m22, x2(i), y2(i))
+                ' Parallel pieces, as on a flat roof, do not cross, so the offset point is taken
+                ' square to the first piece at the node, as at the end nodes.
+                If myline1.isyy = myline2.isyy AndAlso (myline1.isyy OrElse myline1.a = myline2.a) Then
+                    m11.pointInLineVertical(x(i), y(i), x1(i), y1(i))
+                    m12.pointInLineVertical(x(i), y(i), x2(i), y2(i))
+                Else
+                    m11.getIntersection(m21, x1(i), y1(i))
+                    m12.getIntersection(m22, x2(i), y2(i))
+                End If
             End If
         Next
         For i = 0 To x.GetUpperBound(0)
