@@ -196,13 +196,13 @@ Public Class CADwindowTunnel
         ' With dist at or below zero the line starts from the smaller screen x, otherwise from the
         ' larger one, and is then shifted by scale * dist pixels.
         If dist <= 0 Then
-            beforedrawingfirstx = Math.Min(midwidth + scale * (x1 - xc), midwidth + scale * (x2 - xc)) + scale * dist
+            beforedrawingfirstx = Math.Min(midwidth + scale * x1, midwidth + scale * x2) + scale * dist
         Else
-            beforedrawingfirstx = Math.Max(midwidth + scale * (x1 - xc), midwidth + scale * (x2 - xc)) + scale * dist
+            beforedrawingfirstx = Math.Max(midwidth + scale * x1, midwidth + scale * x2) + scale * dist
         End If
         Dim firstaxisvert As Integer = beforedrawingfirstx
-        Dim firstaxishoriz As Integer = midheight - scale * (y1 - yc)
-        Dim secondaxishoriz As Integer = midheight - scale * (y2 - yc)
+        Dim firstaxishoriz As Integer = midheight - scale * y1
+        Dim secondaxishoriz As Integer = midheight - scale * y2
         mybuffer.Graphics.DrawLine(mypen, beforedrawingfirstx, firstaxishoriz, firstaxisvert, secondaxishoriz)
         ' theight * scale is 6 pixels, so the tick marks are 12 pixels long at any zoom.
         mybuffer.Graphics.DrawLine(mypen, Convert.ToInt32(beforedrawingfirstx - theight * scale), firstaxishoriz, Convert.ToInt32(beforedrawingfirstx + theight * scale), firstaxishoriz)
@@ -225,14 +225,14 @@ Public Class CADwindowTunnel
         Dim theight As Double = 6 / scale
         Dim beforedrawingsecondy As Integer
         If dist <= 0 Then
-            beforedrawingsecondy = Math.Min(midheight - scale * (y1 - yc), midheight - scale * (y2 - yc)) - scale * dist
+            beforedrawingsecondy = Math.Min(midheight - scale * y1, midheight - scale * y2) - scale * dist
         Else
-            beforedrawingsecondy = Math.Max(midheight - scale * (y1 - yc), midheight - scale * (y2 - yc)) - scale * dist
+            beforedrawingsecondy = Math.Max(midheight - scale * y1, midheight - scale * y2) - scale * dist
         End If
 
         Dim secondaxishoriz As Integer = beforedrawingsecondy
-        Dim firstaxisvert As Integer = midwidth + scale * (x1 - xc)
-        Dim secondaxisvert As Integer = midwidth + scale * (x2 - xc)
+        Dim firstaxisvert As Integer = midwidth + scale * x1
+        Dim secondaxisvert As Integer = midwidth + scale * x2
 
         mybuffer.Graphics.DrawLine(mypen, firstaxisvert, beforedrawingsecondy, secondaxisvert, secondaxishoriz)
         mybuffer.Graphics.DrawLine(mypen, firstaxisvert, Convert.ToInt32(beforedrawingsecondy - theight * scale), firstaxisvert, Convert.ToInt32(beforedrawingsecondy + theight * scale))
