@@ -12,15 +12,22 @@ Public Class TunnelAndUtilityDialogTests
     Public Sub TunnelDialogOkGivesAFlatRoofedHorseshoeAFiniteOutline()
         Dim start As New FormHandlersTests()
         Dim L As New List(Of MOD_Tunnels.TunnelSection) From {
-            New MOD_Tunnels.TunnelSection(False) With {.SHAPE_TYPE = MOD_Tunnels.TunnelSection.SHAPE_HORSESHOE, .Name = "T", .b = 6, .H = 4, .r = 0}}
+            New MOD_Tunnels.TunnelSection(False) With {.SHAPE_TYPE = MOD_Tunnels.TunnelSection.SHAPE_HORSESHOE, .Name = "T", .b = 6, .H = 1, .r = 1}}
+        Dim render As Timer = Nothing
         FormHandlersTests.OpenDialog("FRM_TunnelSec",
             Sub(f)
-                ' the render timer is never stopped by the form and would tick on after it closes; one tick draws the lining along the flat roof
-                Dim render = CType(FormHandlersTests.M(f, "RenderTimer"), Timer)
-                render.Stop()
+                ' the wall and crown heights typed in the boxes beside their labels
+                Dim beside = Function(label As String) CType(FormHandlersTests.M(f, label), Control).Parent.Controls.OfType(Of TextBox)().Single()
+                FormHandlersTests.Enter(beside("Label46"), "4")
+                FormHandlersTests.Enter(beside("Label44"), "0")
+                ' one tick draws the lining along the flat roof
+                render = CType(FormHandlersTests.M(f, "RenderTimer"), Timer)
                 f.GetType.GetMethod("RenderTimer_Tick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {render, EventArgs.Empty})
                 FormHandlersTests.Click(FormHandlersTests.M(f, "BTNOk"))
             End Sub, L, -1)
+        ' closing the dialog stops its render timer, which would otherwise draw on the disposed form
+        Assert.False(render.Enabled)
+        Assert.Equal({4.0, 0.0}, {L(0).H, L(0).r})
         For Each n In L(0).GenericSection.ControlableSegmentsEx(0).actualsegment.n
             Assert.False(Double.IsNaN(n.y) Or Double.IsInfinity(n.x) Or Double.IsInfinity(n.y))
             Assert.InRange(n.y, 0, 4)

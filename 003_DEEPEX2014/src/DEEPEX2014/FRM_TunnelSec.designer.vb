@@ -2,6 +2,18 @@ Namespace DEEPEX2014
 Partial Class FRM_TunnelSec
     Inherits System.Windows.Forms.Form
 
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
     'Do not modify it using the code editor.
@@ -922,7 +934,7 @@ Partial Class FRM_TunnelSec
         'Panel7
         '
         Me.Panel7.Controls.Add(Me.LAB_L8)
-        Me.Panel7.Controls.Add(Me.TXT_HS_H)
+        Me.Panel7.Controls.Add(Me.TXT_HS_r)
         Me.Panel7.Controls.Add(Me.Label44)
         Me.Panel7.Location = New System.Drawing.Point(9, 83)
         Me.Panel7.Name = "Panel7"
@@ -957,7 +969,7 @@ Partial Class FRM_TunnelSec
         'Panel9
         '
         Me.Panel9.Controls.Add(Me.LAB_L7)
-        Me.Panel9.Controls.Add(Me.TXT_HS_r)
+        Me.Panel9.Controls.Add(Me.TXT_HS_H)
         Me.Panel9.Controls.Add(Me.Label46)
         Me.Panel9.Location = New System.Drawing.Point(9, 50)
         Me.Panel9.Name = "Panel9"
