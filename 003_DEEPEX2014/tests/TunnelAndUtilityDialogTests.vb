@@ -32,6 +32,10 @@ Public Class TunnelAndUtilityDialogTests
             Assert.False(Double.IsNaN(n.y) Or Double.IsInfinity(n.x) Or Double.IsInfinity(n.y))
             Assert.InRange(n.y, 0, 4)
         Next
+        ' the lining region a tunnel instance gets from the section, the flat roof included
+        Dim fx As New List(Of Double), fy As New List(Of Double)
+        L(0).GenericSection.getexSegmentIds(0, 0, 0, 0, fx, fy)
+        Assert.DoesNotContain(fx.Concat(fy), Function(v) Double.IsNaN(v) Or Double.IsInfinity(v))
     End Sub
 
     <Fact>

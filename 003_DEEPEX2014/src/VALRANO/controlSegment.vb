@@ -114,8 +114,15 @@ Namespace DEEPEX2014
                     l1a.getParallelLines(thickness, lav, las, offset)
                     Dim laval As lineFirstdegree, lasal As lineFirstdegree
                     l1b.getParallelLines(thickness, laval, lasal, offset)
-                    lav.getIntersection(laval, xi(i), yi(i))
-                    las.getIntersection(lasal, xa(i), ya(i))
+                    ' Parallel segments, as on a flat roof, do not cross, so the offset point is
+                    ' taken square to the first segment, as at the end points.
+                    If l1a.isyy = l1b.isyy AndAlso (l1a.isyy OrElse l1a.a = l1b.a) Then
+                        lav.pointInLineVertical(x(i), y(i), xi(i), yi(i))
+                        las.pointInLineVertical(x(i), y(i), xa(i), ya(i))
+                    Else
+                        lav.getIntersection(laval, xi(i), yi(i))
+                        las.getIntersection(lasal, xa(i), ya(i))
+                    End If
                 End If
             Next
 
