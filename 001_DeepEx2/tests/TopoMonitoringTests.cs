@@ -60,6 +60,18 @@ namespace DeepEx2.Tests
         }
 
         [Fact]
+        public void UpdateAfterRepeatImport_AddsToFirstSetOfTheTag()
+        {
+            TopoMonitoring m = new TopoMonitoring();
+            m.ImportFromRaw(new List<sMonitoringPointRaw> { Raw("A1", "A", "2023-01-01", 10, 5, 2) });
+            m.ImportFromRaw(new List<sMonitoringPointRaw> { Raw("A1", "A", "2023-01-01", 10, 5, 2) });
+
+            m.UpdateFromRaw(new List<sMonitoringPointRaw> { Raw("A2", "A", "2023-02-01", 10.3, 5, 2) });
+            Assert.Equal(2, m.Measurements.Count);
+            Assert.Equal(2, m.Measurements[0].Points.Count);
+        }
+
+        [Fact]
         public void ReadingsSharingAPointName_MapToTheirOwnDates()
         {
             // one location read three times under its own name, listed out of date order

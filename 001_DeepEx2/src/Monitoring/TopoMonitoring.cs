@@ -90,8 +90,11 @@ namespace DeepEx2.Monitoring
             //create measurement set for existing measurements
             foreach (TopoMeasurementSet mset in this.Measurements)
             {
-                // Throws if two existing sets share a Tag.
-                measurements.Add(mset.Tag, mset);
+                // Where two existing sets share a Tag, new points go to the first of them.
+                if (measurements.ContainsKey(mset.Tag) == false)
+                {
+                    measurements.Add(mset.Tag, mset);
+                }
             }
 
             //create new sets of measurements and append new measurements to existing measurements
