@@ -447,7 +447,7 @@ Partial Public Class FRM_Struts
         Me.TXT_RED_Dplus.Text = R.STR_Dplus
         Me.TXT_RED_Dminus.Text = R.STR_Dminus
         Me.TXT_RED_DpMax.Text = R.STR_DPmax
-        Me.TXT_RED_DPmin.Text = R.STR_Dminus
+        Me.TXT_RED_DPmin.Text = R.STR_DPmin
         Me.TXT_RED_Dtp.Text = R.STR_TP_DT
         If R.STR_KeepSame Then CHK_RED_KeepSame.Checked = True Else CHK_RED_KeepSame.Checked = False
 
