@@ -35,6 +35,25 @@ Public Class WaleAndWallDialogTests
     End Sub
 
     <Fact>
+    Public Sub HydraulicWalerEditsAreDroppedOnCancel()
+        ' one project waler; its clear spacing and first standard length are changed and the
+        ' dialog is cancelled: the project's waler keeps both (the edits went into it directly)
+        Dim start As New FormHandlersTests()
+        Dim P3 = MOD_3D_Project.Project3D
+        Dim H As New MOD_HydraulicWales.HydraulicWale(P3.GeneralInfo.UnitSystem, False) With {.Cclear = 2}
+        Dim L0 = H.STDL(0)
+        P3.HydraulicWalers.Add(H)
+        FormHandlersTests.OpenDialog("FRM_HydraulicWaler",
+            Sub(f)
+                Assert.True(FormHandlersTests.Enter(FormHandlersTests.M(f, "TXT_C"), "7"))
+                Assert.True(FormHandlersTests.Enter(FormHandlersTests.M(f, "TXT_Lstandard"), "9"))
+                FormHandlersTests.Click(FormHandlersTests.M(f, "BTNCancel"))
+            End Sub, 0)
+        Assert.Equal(2.0, P3.HydraulicWalers(0).Cclear)
+        Assert.Equal(L0, P3.HydraulicWalers(0).STDL(0))
+    End Sub
+
+    <Fact>
     Public Sub WallWaterSpacingWithTextIsRefused()
         Dim start As New FormHandlersTests()
         FormHandlersTests.OpenDialog("FRM_Wall",

@@ -44,7 +44,7 @@ Partial Public Class FRM_HydraulicWaler
     End Sub
 
     ''' <summary>
-    ''' Loads the project's walers into the working list, runs the dialog modally and writes the
+    ''' Loads copies of the project's walers into the working list, runs the dialog modally and writes the
     ''' list back only if GetValues was set. iW must be a row loaded here.
     ''' </summary>
     Public Sub New(ByRef iW As Integer)
@@ -52,7 +52,7 @@ Partial Public Class FRM_HydraulicWaler
         InitFormLocale()
         UpdateMyUnits(Project3D.GeneralInfo)
 
-        If Not IsNothing(Project3D.HydraulicWalers) Then HW.AddRange(Project3D.HydraulicWalers)
+        If Not IsNothing(Project3D.HydraulicWalers) Then HW.AddRange(HydraulicWale.CloneList(Project3D.HydraulicWalers))
         If Not IsNothing(Project3D.HydraulicWalers) Then
             Dim i As Integer = -1
             For Each hws In Project3D.HydraulicWalers

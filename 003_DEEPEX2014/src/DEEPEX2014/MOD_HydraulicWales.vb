@@ -985,13 +985,14 @@ Public Module MOD_HydraulicWales
             Next
         End Sub
         ''' <summary>
-        ''' MemberwiseClone is shallow. Each clone shares its STDL list with the original and keeps
-        ''' the same TAG, so changing a clone's STDL also changes the original's.
+        ''' MemberwiseClone is shallow. Each clone keeps the same TAG and gets its own copy of the
+        ''' STDL list, so changing a clone's STDL leaves the original's alone.
         ''' </summary>
         Public Shared Function CloneList(ByRef L As List(Of HydraulicWale)) As List(Of HydraulicWale)
             CloneList = New List(Of HydraulicWale)
             For Each i As HydraulicWale In L
                 CloneList.Add(i.MemberwiseClone)
+                CloneList.Item(CloneList.Count - 1).STDL = New List(Of Double)(i.STDL)
             Next
         End Function
 
