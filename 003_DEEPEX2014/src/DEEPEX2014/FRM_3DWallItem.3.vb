@@ -28,9 +28,8 @@ Partial Public Class FRM_3DWallItem
         ' range checked below.
         Dim wallSectionIndex As Integer = dxWrapper.internalProject.GlobalProjectDB.GetWallSectionIndexByTag(seg.DefaultSectionTag)
 
-        ' An index that is negative or not below Count - 1 leaves the current selection unchanged,
-        ' so the last entry of the list is never picked here.
-        If (wallSectionIndex >= 0) And (wallSectionIndex < CBX_WallSectionCustom.Items.Count - 1) Then
+        ' An index that is negative or past the last entry leaves the current selection unchanged.
+        If (wallSectionIndex >= 0) And (wallSectionIndex <= CBX_WallSectionCustom.Items.Count - 1) Then
             CBX_WallSectionCustom.SelectedIndex = wallSectionIndex
         End If
 
