@@ -79,4 +79,27 @@ Public Class BelowGradeSlopeAndEmbankmentTests
             End Sub, o)
     End Sub
 
+    <Fact>
+    Public Sub EmbankmentSectionPickedIsTheOneKept()
+        ' line on section E1, section E2 picked and OK pressed: the line the caller gets is on E2
+        Dim T = MOD_3D_Project.Project3D.EmbankmentTemplates
+        Dim E1 As New MOD_EmbankmentTemplate.EmbankmentTemplate With {.NAME = "E1", .TAG = "E1"}
+        Dim E2 As New MOD_EmbankmentTemplate.EmbankmentTemplate With {.NAME = "E2", .TAG = "E2"}
+        T.AddRange({E1, E2})
+        Dim o As New MOD_UtilityLines.UtilityNetwork(False)
+        o.Items.Add(New MOD_UtilityLines.ItemLineSegment(False) With {.SECTION_TAG = "E1"})
+        Dim args As Object() = {o}
+        Try
+            FormHandlersTests.OpenDialog("FRM_Embankment3D",
+                Sub(f)
+                    FormHandlersTests.M(f, "CBX_SECTION").SelectedIndex = 1
+                    FormHandlersTests.Click(FormHandlersTests.M(f, "BTNOk"))
+                End Sub, args)
+        Finally
+            T.Remove(E1)
+            T.Remove(E2)
+        End Try
+        Assert.Equal("E2", CType(args(0), MOD_UtilityLines.UtilityNetwork).Items(0).SECTION_TAG)
+    End Sub
+
 End Class

@@ -52,6 +52,12 @@ Public Class FRM_Embankment3D
             ' The name is read from the text box only here. Point, colour and stage edits were
             ' already written into u as they happened.
             u.NAME = TXT_Name.Text
+            ' The chosen section goes to every line segment, which Regenerate below rebuilds from.
+            If CBX_SECTION.SelectedIndex >= 0 Then
+                For Each l In u.Items
+                    l.SECTION_TAG = Project3D.EmbankmentTemplates(CBX_SECTION.SelectedIndex).TAG
+                Next
+            End If
             o = u.Clone(True)
             UtilityNetwork.Regenerate(Project3D.GeneralInfo, Project3D.EmbankmentTemplates, o)
 
