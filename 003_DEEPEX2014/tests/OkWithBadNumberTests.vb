@@ -83,4 +83,19 @@ Public Class OkWithBadNumberTests
         Assert.True(opened)
     End Sub
 
+    <Fact>
+    Public Sub GifSettingsOkWithTextKeepsEverySize()
+        ' height 1000 and width "abc": the dialog stays open and the height is not taken alone
+        Dim start As New FormHandlersTests()
+        Dim before As Integer = MOD_DrawDeepEX2D.DrawDeepEX2D.GIF_Image_Height
+        FormHandlersTests.OpenDialog("FRM_GIF_SETTINGS",
+            Sub(f)
+                FormHandlersTests.M(f, "TXT_Height").Text = CStr(before + 100)
+                FormHandlersTests.M(f, "TXT_Width").Text = "abc"
+                FormHandlersTests.Click(FormHandlersTests.M(f, "BTNOk"))
+                Assert.True(CType(f, Form).Visible)
+            End Sub)
+        Assert.Equal(before, MOD_DrawDeepEX2D.DrawDeepEX2D.GIF_Image_Height)
+    End Sub
+
 End Class

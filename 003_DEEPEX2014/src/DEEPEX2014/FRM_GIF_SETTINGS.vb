@@ -25,7 +25,8 @@ Public Class FRM_GIF_SETTINGS
 
     Private Sub BTNOk_Click(sender As Object, e As EventArgs) Handles BTNOk.Click
 
-        ' Non-numeric text throws here, and fields assigned before the failing one stay saved.
+        ' Non-numeric text in any box keeps the dialog open and leaves every setting unchanged.
+        If Not IsNumeric(TXT_Height.Text) OrElse Not IsNumeric(TXT_Width.Text) OrElse Not IsNumeric(TXT_FontScale.Text) Then MsgBox("Enter a numeric value", MsgBoxStyle.OkOnly, MyProgName & ": Invalid Value") : Exit Sub
         MOD_DrawDeepEX2D.DrawDeepEX2D.GIF_Image_Height = CInt(TXT_Height.Text)
         MOD_DrawDeepEX2D.DrawDeepEX2D.GIF_Image_Width = CInt(TXT_Width.Text)
         MOD_DrawDeepEX2D.DrawDeepEX2D.GIF_Image_FontFactor = CDbl(TXT_FontScale.Text)
