@@ -98,4 +98,19 @@ Public Class OkWithBadNumberTests
         Assert.Equal(before, MOD_DrawDeepEX2D.DrawDeepEX2D.GIF_Image_Height)
     End Sub
 
+    <Fact>
+    Public Sub GraphContainerOkWithAnEmptyDateKeepsTheGraph()
+        ' x typed as 7 and the first date left empty: OK is refused and the graph keeps its x
+        Dim start As New FormHandlersTests()
+        Dim g As New MOD_GraphContainer.GraphContainer
+        FormHandlersTests.OpenDialog("FRM_GraphContainer",
+            Sub(f)
+                FormHandlersTests.M(f, "TXT_x").Text = "7"
+                FormHandlersTests.M(f, "TXT_Date1").Text = ""
+                FormHandlersTests.Click(FormHandlersTests.M(f, "BTN_Ok"))
+                Assert.True(CType(f, Form).Visible)
+            End Sub, g, MOD_3D_Project.Project3D.GeneralInfo)
+        Assert.Equal(0.0, g.x)
+    End Sub
+
 End Class

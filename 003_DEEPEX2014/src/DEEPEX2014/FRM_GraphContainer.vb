@@ -72,8 +72,8 @@ Public Class FRM_GraphContainer
 
         o.DimensionType = CBX_SizeType.SelectedIndex
 
-        ' Both dates are parsed even when the X axis is not a date; unparsable text throws
-        ' FormatException after the earlier fields of o are already set.
+        ' Both dates are parsed even when the X axis is not a date; BTN_Ok_Click lets OK through
+        ' only when every number and both dates parse, so o is never left half set.
         o.MyDate1 = DateTime.Parse(TXT_Date1.Text)
         o.MyDate2 = DateTime.Parse(TXT_Date2.Text)
         o.DateRangeType = CBX_TimeType.SelectedIndex
@@ -101,6 +101,11 @@ Public Class FRM_GraphContainer
 
     Private Sub BTN_Ok_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTN_Ok.Click
 
+        For Each t As TextBox In {TXT_x, TXT_y, TXT_WidthL, TXT_WidthPX, TXT_Width_PER, TXT_HeightL, TXT_HeightPX, TXT_HeightPER, TXT_Ymax, TXT_Ymin}
+            If Not IsNumeric(t.Text) Then MsgBox("Enter a numeric value", MsgBoxStyle.OkOnly, MyProgName & ": Invalid Value") : Exit Sub
+        Next
+        Dim d As Date
+        If Not Date.TryParse(TXT_Date1.Text, d) OrElse Not Date.TryParse(TXT_Date2.Text, d) Then MsgBox("Date not in acceptable format", , "DeepEX: Date format") : Exit Sub
         GetVals = True
         ' Hiding the form ends ShowDialog; GetVals must already be True by then.
         Me.Hide()
