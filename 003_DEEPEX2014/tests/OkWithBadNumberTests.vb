@@ -113,4 +113,26 @@ Public Class OkWithBadNumberTests
         Assert.Equal(0.0, g.x)
     End Sub
 
+    <Fact>
+    Public Sub SoilPlanViewOkWithAnEmptyElevationKeepsTheMap()
+        ' a set with one result, the bottom elevation cleared and OK pressed: the map keeps its soil
+        ' type and elevations (the conversion threw out of the form after the soil type was written)
+        Dim start As New FormHandlersTests()
+        Dim S As New MOD_SoilStatisticalSettings.SoilEstimationSet With {.Name = "S"}
+        S.RES.Add(New MOD_SoilStatisticalSettings.SoilEstimateResultsGroup With {.Name = "phi", .TypeParameter = 0})
+        MOD_SoilStatisticalSettings.SoilEstimationSets.Add(S)
+        Dim map As New MOD_SoilStatPlanMap.SoilStatPlanMap With {.ELTOP = 10, .ELBOT = -20, .SOILTYPE = 0}
+        Try
+            FormHandlersTests.OpenDialog("FRM_STATVIEWPLAN",
+                Sub(f)
+                    FormHandlersTests.M(f, "TXT_ELBOT").Text = ""
+                    FormHandlersTests.Click(FormHandlersTests.M(f, "BTNOk"))
+                End Sub, map)
+        Finally
+            MOD_SoilStatisticalSettings.SoilEstimationSets.Remove(S)
+        End Try
+        Assert.Equal(-20.0, map.ELBOT)
+        Assert.Contains(FormHandlersTests.Boxes, Function(b) b.Contains("Invalid Value"))
+    End Sub
+
 End Class
