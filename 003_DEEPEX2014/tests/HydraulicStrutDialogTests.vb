@@ -82,4 +82,25 @@ Public Class HydraulicStrutDialogTests
         Assert.Equal(A0, P3.HydraulicStruts(0).Ahydraulics)
     End Sub
 
+    <Fact>
+    Public Sub AfterResultsTheHydraulicStrutsOwnAreaIsNoChange()
+        ' results exist; the editor opens on a hydraulic strut of area 123.4 and 123.4 is typed in
+        ' its area box: no reset is asked and the entry stands (it was compared with the ordinary
+        ' strut section of the same index, so it asked, and the harness's Cancel refused it)
+        Dim P3 = MOD_3D_Project.Project3D
+        Dim H As New MOD_HydraulicStruts.HydraulicStrut(True, P3.GeneralInfo, P3.Steel, True)
+        H.MainStrutSection.BM.A = 123.4
+        P3.HydraulicStruts = New List(Of MOD_HydraulicStruts.HydraulicStrut) From {H}
+        Dim valid As Boolean
+        ModMain.IsCalculated = True
+        Try
+            FormHandlersTests.OpenDialog("FRM_HydraulicStruts",
+                Sub(f) valid = FormHandlersTests.Enter(CType(FormHandlersTests.M(f, "TXT_Afix"), Control), "123.4"), 0)
+        Finally
+            ModMain.IsCalculated = False
+        End Try
+        Assert.True(valid)
+        Assert.Empty(FormHandlersTests.Boxes)
+    End Sub
+
 End Class

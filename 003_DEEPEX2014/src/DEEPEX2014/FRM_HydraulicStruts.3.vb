@@ -79,12 +79,12 @@ Partial Public Class FRM_HydraulicStruts
         Dim Answer As Boolean
         Try
             ValidatePositiveNumber(sender)
-            ' Once results exist, a section property may only change if it really differs from the
-            ' value stored on Project3D.Struts at the same index. That means the list order must
-            ' match Project3D.Struts as well as MyST1.
+            ' Once results exist, a value that differs from the selected hydraulic strut's stored
+            ' one asks to reset the results. MyST1 holds the project's own hydraulic struts (and
+            ' the added ones), and Validated has not yet written the new value.
             If IsCalculated = True Then
                 Dim K As Integer = LST_Struts.SelectedIndex
-                Dim d1 As Double = Project3D.Struts(K).BM.A
+                Dim d1 As Double = MyST1(K).MainStrutSection.BM.A
                 ' Non-numeric text throws here and is handled like a failed validation: the edit
                 ' is cancelled and the message is shown.
                 Dim d2 As Double = sender.text
@@ -172,7 +172,7 @@ Partial Public Class FRM_HydraulicStruts
             ValidatePositiveNumber(sender)
             If IsCalculated = True Then
                 Dim K As Integer = LST_Struts.SelectedIndex
-                Dim d1 As Double = Project3D.Struts(K).BM.D
+                Dim d1 As Double = MyST1(K).MainStrutSection.BM.D
                 Dim d2 As Double = sender.text
                 If d1 <> d2 Then
                     Answer = MSG_ResetCalculation()
@@ -305,7 +305,7 @@ Partial Public Class FRM_HydraulicStruts
             ValidatePositiveNumber(sender)
             If IsCalculated = True Then
                 Dim K As Integer = LST_Struts.SelectedIndex
-                Dim d1 As Double = Project3D.Struts(K).BM.E
+                Dim d1 As Double = MyST1(K).MainStrutSection.BM.E
                 Dim d2 As Double = sender.text
                 If d1 <> d2 Then
                     Answer = MSG_ResetCalculation()
@@ -338,7 +338,7 @@ Partial Public Class FRM_HydraulicStruts
             ValidatePositiveNumber(sender)
             If IsCalculated = True Then
                 Dim K As Integer = LST_Struts.SelectedIndex
-                Dim d1 As Double = Project3D.Struts(K).BM.Ixx
+                Dim d1 As Double = MyST1(K).MainStrutSection.BM.Ixx
                 Dim d2 As Double = sender.text
                 If d1 <> d2 Then
                     Answer = MSG_ResetCalculation()
@@ -371,7 +371,7 @@ Partial Public Class FRM_HydraulicStruts
             ValidatePositiveNumber(sender)
             If IsCalculated = True Then
                 Dim K As Integer = LST_Struts.SelectedIndex
-                Dim d1 As Double = Project3D.Struts(K).BM.Iyy
+                Dim d1 As Double = MyST1(K).MainStrutSection.BM.Iyy
                 Dim d2 As Double = sender.text
                 If d1 <> d2 Then
                     Answer = MSG_ResetCalculation()
@@ -404,7 +404,7 @@ Partial Public Class FRM_HydraulicStruts
             ValidatePositiveNumber(sender)
             If IsCalculated = True Then
                 Dim K As Integer = LST_Struts.SelectedIndex
-                Dim d1 As Double = Project3D.Struts(K).BM.k
+                Dim d1 As Double = MyST1(K).MainStrutSection.BM.k
                 Dim d2 As Double = sender.text
                 If d1 <> d2 Then
                     Answer = MSG_ResetCalculation()
@@ -437,7 +437,7 @@ Partial Public Class FRM_HydraulicStruts
             ValidatePositiveNumber(sender)
             If IsCalculated = True Then
                 Dim K As Integer = LST_Struts.SelectedIndex
-                Dim d1 As Double = Project3D.Struts(K).BM.Sxx
+                Dim d1 As Double = MyST1(K).MainStrutSection.BM.Sxx
                 Dim d2 As Double = sender.text
                 If d1 <> d2 Then
                     Answer = MSG_ResetCalculation()

@@ -27,11 +27,11 @@ Partial Public Class FRM_HydraulicStruts
         Dim PROJ_SUpdate As Boolean
         Try
             ValidatePositiveNumber(sender)
-            ' Once results are calculated, the entered value is compared with the stored project
-            ' strut, not with the working copy in MyST1.
+            ' Once results are calculated, the entered value is compared with the selected
+            ' hydraulic strut in MyST1, which holds the project's own hydraulic struts.
             If IsCalculated = True Then
                 Dim Index As Integer = LST_Struts.SelectedIndex
-                Dim OldValue As Double = Project3D.Struts(Index).BM.Syy
+                Dim OldValue As Double = MyST1(Index).MainStrutSection.BM.Syy
                 Dim NewValue As Double = sender.text
                 If OldValue <> NewValue Then
                     ' Declining the prompt cancels the change, and focus stays in the box.
@@ -68,7 +68,7 @@ Partial Public Class FRM_HydraulicStruts
 
             If IsCalculated = True Then
                 Dim Index As Integer = LST_Struts.SelectedIndex
-                Dim OldValue As Double = Project3D.Struts(Index).BM.tf
+                Dim OldValue As Double = MyST1(Index).MainStrutSection.BM.tf
                 Dim NewValue As Double = sender.text
                 If OldValue <> NewValue Then
                     PROJ_SUpdate = MSG_ResetCalculation()
@@ -111,10 +111,10 @@ Partial Public Class FRM_HydraulicStruts
                 Dim OldValue As Double
                 ' Section Type 1 keeps its thickness in tP, and other types keep it in tw. The
                 ' comparison reads the field that type uses.
-                If Project3D.Struts(Index).BM.Type = 1 Then
-                    OldValue = Project3D.Struts(Index).BM.tP
+                If MyST1(Index).MainStrutSection.BM.Type = 1 Then
+                    OldValue = MyST1(Index).MainStrutSection.BM.tP
                 Else
-                    OldValue = Project3D.Struts(Index).BM.tw
+                    OldValue = MyST1(Index).MainStrutSection.BM.tw
                 End If
 
                 Dim NewValue As Double = sender.text
@@ -167,7 +167,7 @@ Partial Public Class FRM_HydraulicStruts
             ValidatePositiveNumber(sender)
             If IsCalculated = True Then
                 Dim Index As Integer = LST_Struts.SelectedIndex
-                Dim OldValue As Double = Project3D.Struts(Index).BM.Zxx
+                Dim OldValue As Double = MyST1(Index).MainStrutSection.BM.Zxx
                 Dim NewValue As Double = sender.text
                 If OldValue <> NewValue Then
                     PROJ_SUpdate = MSG_ResetCalculation()
@@ -201,7 +201,7 @@ Partial Public Class FRM_HydraulicStruts
 
             If IsCalculated = True Then
                 Dim Index As Integer = LST_Struts.SelectedIndex
-                Dim OldValue As Double = Project3D.Struts(Index).BM.Zyy
+                Dim OldValue As Double = MyST1(Index).MainStrutSection.BM.Zyy
                 Dim NewValue As Double = sender.text
                 If OldValue <> NewValue Then
                     PROJ_SUpdate = MSG_ResetCalculation()
@@ -228,7 +228,7 @@ Partial Public Class FRM_HydraulicStruts
             ValidatePositiveNumber(sender)
             If IsCalculated = True Then
                 Dim Index As Integer = LST_Struts.SelectedIndex
-                Dim OldValue As Double = Project3D.Struts(Index).BM.J
+                Dim OldValue As Double = MyST1(Index).MainStrutSection.BM.J
                 Dim NewValue As Double = sender.text
                 If OldValue <> NewValue Then
                     PROJ_SUpdate = MSG_ResetCalculation()
@@ -261,7 +261,7 @@ Partial Public Class FRM_HydraulicStruts
             ValidatePositiveNumber(sender)
             If IsCalculated = True Then
                 Dim Index As Integer = LST_Struts.SelectedIndex
-                Dim OldValue As Double = Project3D.Struts(Index).BM.W
+                Dim OldValue As Double = MyST1(Index).MainStrutSection.BM.W
                 Dim NewValue As Double = sender.text
                 If OldValue <> NewValue Then
                     PROJ_SUpdate = MSG_ResetCalculation()
