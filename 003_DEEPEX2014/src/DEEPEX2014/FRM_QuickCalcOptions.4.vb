@@ -54,9 +54,9 @@ Partial Public Class FRM_QuickCalcOptions
             Dim mText As String
             Dim nMax As Integer
             nMax = CInt(TXT_Pr2.Text)
-            ' The upper bound is the larger of the second stage box and the section's stage count.
-            ' For example, with TXT_Pr2 = 3 and 5 stages, Pr1 may be 0 to 5.
-            nMax = Math.Max(nMax, MOD_3D_Project.Project3D.DesignSections(nDesignSection).GetNumberOfStages())
+            ' The upper bound is the smaller of the second stage box and the section's stage count.
+            ' For example, with TXT_Pr2 = 3 and 5 stages, Pr1 may be 0 to 3.
+            nMax = Math.Min(nMax, MOD_3D_Project.Project3D.DesignSections(nDesignSection).GetNumberOfStages())
             Dim nMin As Integer = 0
             If nTemp < nMin Or nTemp > nMax Then
                 mText = "Enter a stage between " & CStr(nMin) & " and " & CStr(nMax)
