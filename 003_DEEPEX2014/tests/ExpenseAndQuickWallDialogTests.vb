@@ -63,4 +63,27 @@ Public Class ExpenseAndQuickWallDialogTests
             End Sub, 0, 0, False, False)
     End Sub
 
+    <Fact>
+    Public Sub ASectionPickedInTheWallElementGridGetsItsThickness()
+        Dim start As New FormHandlersTests()
+        Dim DS = MOD_3D_Project.Project3D.DesignSections(0)
+        DS.AddStage(MOD_3D_Project.Project3D, "")
+        DS.Nstages = DS.GetNumberOfStages()
+        MOD_WallElements.AddNewWallElement(DS, 0, 0, DS.MyWall(0).X, DS.MyWall(0).Top, DS.MyWall(0).Top - 5)
+        ReDim Preserve MOD_3D_Project.Project3D.WallSections(1)
+        MOD_3D_Project.Project3D.WallSections(1) = New MOD_Walls.Wall With {.Name = "W2"}
+        ' stage 1's section changed to another in the grid and back: its thickness is the one stage 0
+        ' shows for that section (the grid was read as a cell, which threw, so it kept -1)
+        FormHandlersTests.OpenDialog("FRM_QuickWall",
+            Sub(f)
+                Dim G = CType(FormHandlersTests.M(f, "DGR"), DataGridView)
+                Dim S = MOD_3D_Project.Project3D.WallSections
+                Dim own = CStr(G(1, 0).Value)
+                G(2, 1).Value = -1
+                G(1, 1).Value = If(own.StartsWith("0:"), "1: " & S(1).Name, "0: " & S(0).Name)
+                G(1, 1).Value = own
+                Assert.Equal(CDbl(G(2, 0).Value), CDbl(G(2, 1).Value))
+            End Sub, 0, DS.WallElements.Count - 1, True, True)
+    End Sub
+
 End Class

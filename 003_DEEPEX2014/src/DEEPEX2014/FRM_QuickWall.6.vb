@@ -233,7 +233,7 @@ Partial Public Class FRM_QuickWall
         i = e.RowIndex
         With Project3D
             Try
-                Myval = CStr(sender.Value)
+                Myval = CStr(DGR.Item(j, e.RowIndex).Value)
                 'retrive the current property index
                 For i = 0 To Project3D.WallSections.GetUpperBound(0)
                     If Myval = CStr(i) & ": " & Project3D.WallSections(i).Name Then
@@ -245,9 +245,9 @@ Partial Public Class FRM_QuickWall
                                 ' used when the grid is filled.
                                 WINPARA_SetDefaultWallMaterial(.WallSections(mySel), 0, MyMat, myWT, Project3D.Concrete, Project3D.Steel, .DesignSections(nDS).ShapeType, Project3D.Timber, Project3D.RebarSteel)
                                 [iS] = PAR_GEN_WALL_TH(.WallSections(mySel), myWT, Project3D.GeneralInfo.UnitSystem, Project3D.GeneralInfo, Myissue, "", False, .DesignSections(nDS).ShapeType, .DesignSections(nDS).MyWall(MyWindex), Project3D, .DesignSections(nDS).IgnoreWallHoopAction)
-                                DGR.Item(2, i).Value = Math.Round([iS], 3)
+                                DGR.Item(2, e.RowIndex).Value = Math.Round([iS], 3)
                             Catch ex As Exception
-                                DGR.Item(2, i).Value = 0
+                                DGR.Item(2, e.RowIndex).Value = 0
                             End Try
                         End If
                         Exit For
