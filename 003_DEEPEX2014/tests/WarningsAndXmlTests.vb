@@ -75,4 +75,21 @@ Public Class WarningsAndXmlTests
         Assert.Equal(Today, MOD_YIELDPOINT.YieldPointConnect.ParseYieldPointDate("17/12/2026"))
     End Sub
 
+    <Fact>
+    Public Sub AWarningPickedInTheTreeShowsItsOwnDetails()
+        ' the second warning picked in the tree (as the arrow keys or a click do): its description
+        ' shows (the handler ran on Click and NodeMouseClick only, before the selection moved)
+        Dim start As New FormHandlersTests()
+        Dim DS = MOD_3D_Project.Project3D.DesignSections(0)
+        DS.MyWarnings.Clear()
+        DS.MyWarnings.Add(New MOD_Warnings.Warning With {.Subject = "A", .Description = "first"})
+        DS.MyWarnings.Add(New MOD_Warnings.Warning With {.Subject = "B", .Description = "second"})
+        FormHandlersTests.OpenDialog("FRM_ShowWarnings",
+            Sub(f)
+                Dim T = CType(FormHandlersTests.M(f, "TreeView1"), TreeView)
+                T.SelectedNode = T.Nodes(0).Nodes(1)
+                Assert.Equal("second", CType(FormHandlersTests.M(f, "TXT_Description"), Control).Text)
+            End Sub, False, 0, False)
+    End Sub
+
 End Class

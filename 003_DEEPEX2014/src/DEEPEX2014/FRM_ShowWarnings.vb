@@ -117,7 +117,7 @@ Public NotInheritable Class FRM_ShowWarnings
 
     End Sub
 
-    Private Sub TREEview_AfterSelect(sender As Object, e As EventArgs) Handles TreeView1.Click, TreeView1.NodeMouseClick
+    Private Sub TREEview_AfterSelect(sender As Object, e As EventArgs) Handles TreeView1.AfterSelect
 
         Try
             Dim level As Integer = TreeView1.SelectedNode.Level
