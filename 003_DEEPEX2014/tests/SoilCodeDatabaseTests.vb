@@ -64,6 +64,27 @@ Public Class SoilCodeDatabaseTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub ATextFileWithNoLineAfterItsLastRecordImportsEveryRecord()
+        ' a header and two 42-field records, the file ending with the second record's line end:
+        ' both come into the grid (the count took a line after the last record for granted)
+        Dim start As New FormHandlersTests()
+        Dim file = IO.Path.GetTempFileName()
+        Dim rec = Function(n As String) "T" & vbTab & n & vbTab & "0" & String.Concat(Enumerable.Repeat(vbTab & "1", 39)) & vbCrLf
+        IO.File.WriteAllText(file, "'CODE" & vbCrLf & rec("R1") & rec("R2"))
+        Try
+            FormHandlersTests.OpenDialog("FRM_SoilCodeSummary",
+                Sub(f)
+                    Dim G = CType(FormHandlersTests.M(f, "DGR"), DataGridView)
+                    Dim n = G.Rows.Count
+                    f.GetType.GetMethod("InsertCombsFromFIle1", BF).Invoke(f, {file})
+                    Assert.Equal({"R1", "R2"}, Enumerable.Range(n, G.Rows.Count - n).Select(Function(r) CStr(G(1, r).Value)).ToArray)
+                End Sub, 0, False)
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
     ''' <summary>
     ''' Each tab of the form, as SCODES EDIT opens it, shows every button it holds whole, within each
     ''' container up to the form (the generated layout put every container at (3,3), 200 x 100, so Exit

@@ -257,9 +257,10 @@ Partial Public Class FRM_SoilCodeSummary
                     strAll = strAll & sOnce & vbCrLf
                     NumLineGuess = NumLineGuess + 1
                 Loop
-                ' After the loop NumLineGuess is the line count minus one. This makes it the line
-                ' count minus two, which is the number of records read.
-                NumLineGuess = NumLineGuess + (-1)
+                ' After the loop NumLineGuess is the line count minus one, the header taken off. An empty
+                ' last line (the save writes one after the records) is taken off too, which leaves the
+                ' number of records read.
+                If sOnce = "" Then NumLineGuess = NumLineGuess + (-1)
                 FileClose(6)
 
                 TStr1 = strAll
@@ -513,9 +514,8 @@ Partial Public Class FRM_SoilCodeSummary
                     DGR(41, IC).Value = tau0
 
                     ' The exit check sits after the parse, so one record is always attempted.
-                    ' Since NumLineGuess is the line count minus two, the file must hold a header,
-                    ' the records and one more line after the last record. For example, 5 lines (a
-                    ' header, 3 records and a trailing line) give NumLineGuess 3, and the loop
+                    ' NumLineGuess is the number of records, with or without an empty line after the
+                    ' last one. For example, a header and 3 records give NumLineGuess 3, and the loop
                     ' stops after the third record.
                     If LNG > NumLineGuess Then
                         Exit Do
