@@ -82,4 +82,18 @@ Public Class MainWindowCommandTests
         Handle(W, "RBTM_Change_EraseStageAll_Click", Nothing)
         Assert.Equal({2}, DS.Soil_Changes.Select(Function(c) c.nACT).ToArray())
     End Sub
+
+    <Fact>
+    Public Sub ToeAutoDesignLeavesTheSupportsRedesignChoice()
+        ' supports redesign on, toe auto-design ticked off: the supports stay redesigned and the
+        ' toe choice is stored (the supports flag took the toe box's state, off)
+        Dim DS = NewSection(0)
+        DS.Auto_Redesign_Supports = True
+        DS.Auto_Redesign_Toe = True
+        Dim box As New Elegant.Ui.CheckBox With {.Name = "CHK_Toe_AutoDesign", .Checked = False}
+        Dim W = MainWindow(0, {0}, box)
+        Handle(W, "CHK_Toe_AutoDesign_Click", box)
+        Assert.True(DS.Auto_Redesign_Supports)
+        Assert.False(DS.Auto_Redesign_Toe)
+    End Sub
 End Class

@@ -73,7 +73,7 @@ Partial Class DeepMainElegant
         Ntemp = GetMyDSparent(Project3D.DesignSections, Ntemp)
         Try
 
-            Project3D.DesignSections(Ntemp).Auto_Redesign_Supports = CHK_Toe_AutoDesign.Checked
+            Project3D.DesignSections(Ntemp).Auto_Redesign_Toe = CHK_Toe_AutoDesign.Checked
             Project3D.DesignSections(Ntemp).DEEP_RED.Use_Toe_FS = CHK_Toe_AutoDesign.Checked
         Catch ex As System.Exception
         End Try
