@@ -96,4 +96,30 @@ Public Class MainWindowCommandTests
         Assert.True(DS.Auto_Redesign_Supports)
         Assert.False(DS.Auto_Redesign_Toe)
     End Sub
+
+    <Fact>
+    Public Sub SaveInTheOldFormatWritesTheOpenProjectsFile()
+        ' a.DEEP saved with Save As, then b.DEEP open and saved (old text format): b.DEEP is
+        ' written and the project keeps its name (a.DEEP was overwritten and the project renamed)
+        FEM2DAnalysisTests.NewProject("FastSave")
+        Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "fastsave" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(folder)
+        Dim savedAs = IO.Path.Combine(folder, "a" & FileEXT), opened = IO.Path.Combine(folder, "b" & FileEXT)
+        Dim W = CType(Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(DeepMainElegant)), DeepMainElegant)
+        GetType(DeepMainElegant).GetProperty("SaveFileDialog1", BF).SetValue(W, New SaveFileDialog With {.FileName = savedAs})
+        GetType(DeepMainElegant).GetProperty("ProgressBar1", BF).SetValue(W, New ProgressBar)
+        MyProjectFilename = opened
+        MOD_XML_Save.XML_DeepEX_Save.SaveMode = MOD_XML_Save.XML_DeepEX_Save.SaveMode_TXT
+        Dim closer = FormHandlersTests.CloseMessageBoxes()
+        Try
+            GetType(DeepMainElegant).GetMethod("FastSaveMyFile", BF).Invoke(W, {FreeFile(), MyInputVersion, MOD_3D_Project.Project3D.DesignSections(0)})
+        Finally
+            closer.Dispose()
+            MOD_XML_Save.XML_DeepEX_Save.SaveMode = MOD_XML_Save.XML_DeepEX_Save.SaveMode_XML
+        End Try
+        Assert.True(IO.File.Exists(opened))
+        Assert.False(IO.File.Exists(savedAs))
+        Assert.Equal(opened, MyProjectFilename)
+        IO.Directory.Delete(folder, True)
+    End Sub
 End Class

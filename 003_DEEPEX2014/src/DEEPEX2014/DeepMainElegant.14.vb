@@ -73,7 +73,8 @@ Partial Public Class DeepMainElegant
                                      X5, Project3D)
 
                 Case 1
-                    ' OldSaveFormat writes to SaveFileDialog1.FileName, not to MyProjectFilename.
+                    ' OldSaveFormat writes to SaveFileDialog1.FileName, so it is set to MyProjectFilename.
+                    SaveFileDialog1.FileName = MyProjectFilename
                     OldSaveFormat(InputVersion, tempBsaveR, X4, TimeSave1, iFILE, X5)
                 Case Else
 
