@@ -92,4 +92,19 @@ Public Class BuildingDamageTests
         Assert.Equal(3, S.ReturnAlertMaxLevelTopo(7.2, 0.0, -1.0))
         Assert.Equal(1, S.ReturnAlertMaxLevelTopo(3.0, 0.0, -1.0))
     End Sub
+
+    <Fact>
+    Public Sub TheProgressBarShowsTheShareOfStructuresCalculated()
+        ' 1 of 4 structures calculated: the bar stands at 25 % (it stayed at 0)
+        FRM_CalcProgress.InitialItems = 4
+        FRM_CalcProgress.CurrentItems = 0
+        Dim F As New FRM_CalcProgress
+        Try
+            FRM_CalcProgress.CurrentItems = 1
+            F.UpdateFrm()
+            Assert.Equal(25, CType(F.Controls.Find("ProgressBar1", True)(0), ProgressBar).Value)
+        Finally
+            F.Close()
+        End Try
+    End Sub
 End Class

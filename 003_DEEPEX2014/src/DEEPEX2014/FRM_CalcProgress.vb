@@ -47,6 +47,7 @@ Public Class FRM_CalcProgress
             p = Math.Min(100 - (100 * CurrentItems) / InitialItems, 100)
             SetControlPropertyThreadSafe(Label1, "Text", "Items to calculate: " & CurrentItems & " of " & InitialItems)
         End If
+        SetControlPropertyThreadSafe(ProgressBar1, "Value", CInt(p))
     End Sub
     Private Sub FRM_Paing(sender As Object, e As PaintEventArgs) Handles Me.Paint
     End Sub
