@@ -71,9 +71,7 @@ Partial Public Class DeepMainElegant
                                                                                                                      Project3D.DesignSections(nDesignSection).Staging(0).S(iStage).EQ_Use,
                                                                                                                      True, myScratchWriter, True, Project3D, 0)
 
-                    ' The per-surface listing is built only when LangNumber is not 1. Otherwise
-                    ' the report and title stay as set above.
-                    If LangNumber <> 1 Then
+                    ' The per-surface listing is built for every language, as the passive search's result is.
                         ActiveThrustReport = ""
                         ' This writes one line per entry of MyCFS. An empty array has upper bound
                         ' -1, so no lines are written.
@@ -90,7 +88,6 @@ Partial Public Class DeepMainElegant
                                 & Project3D.GeneralInfo.UnitF & vbCrLf
                         Next
                         Msg2 = lstr(5244)
-                    End If
                     ' The stage is flagged as calculated even though only the active thrust search
                     ' ran here.
                     Project3D.DesignSections(nDesignSection).Staging(0).S(iStage).SlopeStabIsCalculated = True
