@@ -338,6 +338,24 @@ Public Class FormsTests
     End Sub
 
     <Fact>
+    Public Sub ATimberStrutIsDrawnWithItsTimberSection()
+        ' encapDesignSection draws each support by sup.render(myBlck, Me, indx, ...): a strut of timber
+        ' section type (2), index 0 of the timber struts, 0.3 deep, in a project with no hydraulic
+        ' strut; its side view is 0.3 deep (it was looked up in the hydraulic struts and threw)
+        Dim sup As New MOD_Supports.Support With {.Type = 1, .StrutSectionType = 2, .Index = 0, .IsActive = {True}, .Lfree = 10, .WaleBeamIndex = -1, .WaleBeamIndexEnd = -1}
+        Dim DS As New MOD_DesignSectionClass.DesignSection
+        DS.ProjectInfo.ConvDX = 1
+        Dim refs As New CalnotoCad.globalArrayReferenceClass(Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing,
+                                                             New List(Of MOD_BoringClass.Boring), Nothing, New List(Of MOD_HydraulicStruts.HydraulicStrut), Nothing, "",
+                                                             New List(Of MOD_TimberSections.TimberSection) From {New MOD_TimberSections.TimberSection(0.3, 0.2)})
+        Dim blck As New CalnotoCad.classEntitiesCollection
+        Call New CalnotoCad.encapSupport(sup).render(blck, New CalnotoCad.encapDesignSection(DS, refs), 0, False, 0, False, Nothing)
+        ' the strut runs along the block's y axis, 10 long, its depth across it
+        Dim xs = blck.simpleBlocks.SelectMany(Function(b) b.entities).OfType(Of CalnotoCad.slineType).SelectMany(Function(l) l.vertex.Select(Function(v) v.x)).ToArray
+        Assert.Equal(0.3, xs.Max - xs.Min, 6)
+    End Sub
+
+    <Fact>
     Public Sub LayerMarkedOffInALayerFileIsImportedOff()
         ' FRM_DXFsettings' Import: New classEntitiesCollection, importLayersFromFileToCollection(file); the
         ' state column holds ON or OFF, as the Export writes it (sLayerClass.toString)

@@ -623,7 +623,13 @@ Namespace DEEPEX2014.CalnotoCad
                         indentOfStrut = (thisSupport.Lfree - strLengthNetOfWales) / 2
                     End If
 
-                    If Not (thisSupport.StrutSectionType = 0) Then
+                    If thisSupport.StrutSectionType = 2 Then
+                        ' A timber strut is drawn as a beam of the timber section's depth and width, the
+                        ' temporary rectangular beam by which timber walers are outlined.
+                        Dim TMBS = parentDS.arrayRefs.rTimberStruts(thisSupport.Index)
+                        Dim encapST As New encapSteelBeam(New MOD_SteelBeams.SteelBeam With {.D = TMBS.D, .bf = TMBS.b, .Type = 2})
+                        encapST.renderWithCuts(blck, parentDS, x0, y0, ang, strLengthNetOfWales, CutOffLength - indentOfStrut, layerName, 90, 90)
+                    ElseIf Not (thisSupport.StrutSectionType = 0) Then
                         Dim HS = parentDS.arrayRefs.rHydraulicStruts(thisSupport.Index)
                         renderHydraulics(blck, parentDS, New sVertexType(x0, y0, 0), HS, strLengthNetOfWales, False, 0, CutOffLength - indentOfStrut, layerName)
                     Else
@@ -656,7 +662,11 @@ Namespace DEEPEX2014.CalnotoCad
                         renderWale(blck, thisWale, parentDS, thisMnStrutLength.x / 2, thisMnStrutLength.y / 2, 90 - parentDS.convertAngle(thisSupport.Angle), layerName, P3.HydraulicWalers)
                     End If
 
-                    If Not (thisSupport.StrutSectionType = 0) Then
+                    If thisSupport.StrutSectionType = 2 Then
+                        Dim TMBS = parentDS.arrayRefs.rTimberStruts(thisSupport.Index)
+                        Dim encapST As New encapSteelBeam(New MOD_SteelBeams.SteelBeam With {.D = TMBS.D, .bf = TMBS.b, .Type = 2})
+                        encapST.renderWithCuts(blck, parentDS, thisMnStrutLength.x, thisMnStrutLength.y, ang, strtLngth, CutOffLength, layerName, thisSupport.Angle - 90, thisSupport.Angle - 90)
+                    ElseIf Not (thisSupport.StrutSectionType = 0) Then
                         Dim HS = parentDS.arrayRefs.rHydraulicStruts(thisSupport.Index)
                         renderHydraulics(blck, parentDS, thisMnStrutLength, HS, strtLngth, True, thisSupport.Angle - 90, CutOffLength, layerName)
                     Else
