@@ -79,4 +79,15 @@ Public Class FESupportAndWaterLoadTests
         Assert.Equal(-25.0, CDbl(t(11)), 6)
     End Sub
 
+    <Fact>
+    Public Sub APointOnAVerticalPieceOfAFacingIsInTheFacing()
+        ' a soil nail facing from (0, 0) down to (0, -5), then out to (1, -6): the point (0, -2) on
+        ' the vertical piece is in it (its slope divided by zero, a NaN residual), (0.5, -2) is not
+        Dim L As New ModBorings.SurfaceLine
+        L.GenerateFromDpoints({New Dpoint With {.X = 0, .Y = 0}, New Dpoint With {.X = 0, .Y = -5}, New Dpoint With {.X = 1, .Y = -6}})
+        Dim F As New FEfacing(L, 1, 1, 1, 0, 0.001)
+        Assert.True(F.InWall(0.0, -2.0))
+        Assert.False(F.InWall(0.5, -2.0))
+    End Sub
+
 End Class

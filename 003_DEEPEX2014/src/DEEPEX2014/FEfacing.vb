@@ -52,8 +52,8 @@ Public Class FEfacing
             ' is expected in descending y order.
             If Math.Round(y, 5) <= Math.Round(GeoNodes.Item(i).y, 5) And Math.Round(y, 5) >= Math.Round(GeoNodes.Item(i + 1).y, 5) Then '
                 ' Residual of the segment's line equation at (x, y); within 0.00001 counts as on
-                ' the facing.
-                If Math.Abs(((GeoNodes.Item(i + 1).y - GeoNodes.Item(i).y) / (GeoNodes.Item(i + 1).x - GeoNodes.Item(i).x) * (x - GeoNodes.Item(i + 1).x) - (y - GeoNodes.Item(i + 1).y))) <= 0.00001 Then
+                ' the facing. A vertical segment has no slope, so there x itself is compared.
+                If (GeoNodes.Item(i + 1).x = GeoNodes.Item(i).x AndAlso Math.Abs(x - GeoNodes.Item(i + 1).x) <= 0.00001) OrElse Math.Abs(((GeoNodes.Item(i + 1).y - GeoNodes.Item(i).y) / (GeoNodes.Item(i + 1).x - GeoNodes.Item(i).x) * (x - GeoNodes.Item(i + 1).x) - (y - GeoNodes.Item(i + 1).y))) <= 0.00001 Then
                     Return True
                 End If
             End If
