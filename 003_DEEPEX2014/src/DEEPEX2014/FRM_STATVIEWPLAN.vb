@@ -77,7 +77,7 @@ Public Class FRM_STATVIEWPLAN
         Dim stp As Integer = SoilEstimationSets(setindex).RES(restindex).TypeParameter
         s.ItemType = stp
         s.SOILTYPE = CBX_SOILTYPE.SelectedIndex
-        ' BTNOk_Click lets OK through only with numeric elevations.
+        ' BTNOk_Click lets OK through to here only with numeric elevations.
         s.ELTOP = (CDbl(Me.TXT_ELTOP.Text))
         s.ELBOT = (CDbl(Me.TXT_ELBOT.Text))
         s.IsVisible = CHK_IsVisible.Checked
@@ -106,7 +106,7 @@ Public Class FRM_STATVIEWPLAN
     End Sub
 
     Private Sub BTNOk_Click(sender As Object, e As EventArgs) Handles BTNOk.Click
-        If Not IsNumeric(TXT_ELTOP.Text) OrElse Not IsNumeric(TXT_ELBOT.Text) Then MsgBox("Enter a numeric value", MsgBoxStyle.OkOnly, MyProgName & ": Invalid Value") : Exit Sub
+        If CBX_SET.SelectedIndex >= 0 AndAlso CBX_ResultType.SelectedIndex >= 0 AndAlso (Not IsNumeric(TXT_ELTOP.Text) OrElse Not IsNumeric(TXT_ELBOT.Text)) Then MsgBox("Enter a numeric value", MsgBoxStyle.OkOnly, MyProgName & ": Invalid Value") : Exit Sub
         getvals = True
         Me.Hide()
     End Sub
