@@ -76,6 +76,10 @@ Public Class ExpenseAndQuickWallDialogTests
         ' shows for that section (the grid was read as a cell, which threw, so it kept -1)
         FormHandlersTests.OpenDialog("FRM_QuickWall",
             Sub(f)
+                ' ticking 'Use different section at each stage' shows the grid; its current cell may be
+                ' none then, which the current-cell handler read outside its Try
+                CType(FormHandlersTests.M(f, "CHK_WALL_ELEM_UseDifferentSection"), CheckBox).Checked = False
+                CType(FormHandlersTests.M(f, "CHK_WALL_ELEM_UseDifferentSection"), CheckBox).Checked = True
                 Dim G = CType(FormHandlersTests.M(f, "DGR"), DataGridView)
                 Dim S = MOD_3D_Project.Project3D.WallSections
                 Dim own = CStr(G(1, 0).Value)

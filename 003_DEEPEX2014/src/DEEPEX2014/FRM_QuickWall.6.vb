@@ -266,6 +266,8 @@ Partial Public Class FRM_QuickWall
         Dim MyMat As String = ""
         Dim Myval As String = ""
         Dim Myissue As String = ""
+        ' The grid raises this with no current cell too (when it is cleared or its handle made).
+        If DGR.CurrentCell Is Nothing Then Exit Sub
         j = DGR.CurrentCell.ColumnIndex
         i = DGR.CurrentCell.RowIndex
         With Project3D
