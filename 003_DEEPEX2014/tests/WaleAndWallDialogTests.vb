@@ -56,18 +56,18 @@ Public Class WaleAndWallDialogTests
     <Fact>
     Public Sub HydraulicWalerFirstOneIsMadeInTheDialog()
         ' a project with no hydraulic waler: the dialog opens on row 0 as the ribbon button asks, and
-        ' a new waler made there and confirmed is the project's (selecting row 0 of the empty list threw)
+        ' the waler typed there and confirmed is the project's (selecting row 0 of the empty list threw)
         Dim start As New FormHandlersTests()
         Dim P3 = MOD_3D_Project.Project3D
         P3.HydraulicWalers.Clear()
         FormHandlersTests.OpenDialog("FRM_HydraulicWaler",
             Sub(f)
-                FormHandlersTests.Click(FormHandlersTests.M(f, "RBTN_New1"))
+                Assert.True(FormHandlersTests.Enter(FormHandlersTests.M(f, "TXT_HYD_Lmax"), "12.5"))
                 FormHandlersTests.Click(FormHandlersTests.M(f, "BTNOk"))
             End Sub, 0)
-        Dim made = P3.HydraulicWalers.Count
+        Dim made = P3.HydraulicWalers.ToList()
         P3.HydraulicWalers.Clear()
-        Assert.Equal(1, made)
+        Assert.Equal(12.5, Assert.Single(made).HYD_Lmax)
     End Sub
 
     <Fact>

@@ -45,7 +45,7 @@ Partial Public Class FRM_HydraulicWaler
 
     ''' <summary>
     ''' Loads copies of the project's walers into the working list, runs the dialog modally and writes the
-    ''' list back only if GetValues was set. iW is the row selected; with no walers none is.
+    ''' list back only if GetValues was set. iW must be a row loaded here (row 0 of a new waler when there is none).
     ''' </summary>
     Public Sub New(ByRef iW As Integer)
         InitializeComponent()
@@ -62,7 +62,9 @@ Partial Public Class FRM_HydraulicWaler
                 Lindx.Add(i)
             Next
         End If
-        LST_Wales.SelectedIndex = Math.Min(iW, LST_Wales.Items.Count - 1)
+        ' With no waler yet the dialog starts on a new one, as the edit boxes need a row.
+        If HW.Count = 0 Then RBTN_New1_Click(Nothing, Nothing)
+        LST_Wales.SelectedIndex = iW
 
         ' Blocks until the form closes, so everything below runs after the user is done.
         Me.ShowDialog()
