@@ -105,7 +105,7 @@ Public Class FRM_GraphContainer
             If Not IsNumeric(t.Text) Then MsgBox("Enter a numeric value", MsgBoxStyle.OkOnly, MyProgName & ": Invalid Value") : Exit Sub
         Next
         Dim d As Date
-        If Not Date.TryParse(TXT_Date1.Text, d) OrElse Not Date.TryParse(TXT_Date2.Text, d) Then MsgBox("Date not in acceptable format", , "DeepEX: Date format") : Exit Sub
+        If Not Date.TryParse(TXT_Date1.Text, d) OrElse Not Date.TryParse(TXT_Date2.Text, d) Then MsgBox("Date not in acceptable format", , MyProgName & ": Date format") : Exit Sub
         GetVals = True
         ' Hiding the form ends ShowDialog; GetVals must already be True by then.
         Me.Hide()
