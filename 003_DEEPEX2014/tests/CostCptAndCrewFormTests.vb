@@ -2,8 +2,8 @@ Imports System.Reflection
 Imports DEEPEX2014
 
 ''' <summary>
-''' The cost form's dewatering entry and positive-number check, the CPT form's log name, and the
-''' crews form's refusal of a non-numeric area.
+''' The cost form's dewatering entry, positive-number check and copy of the project's costs, the
+''' CPT form's log name, and the crews form's refusal of a non-numeric area.
 ''' </summary>
 Public Class CostCptAndCrewFormTests
     Private Const BF As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
@@ -31,6 +31,25 @@ Public Class CostCptAndCrewFormTests
             Dim ex = Assert.Throws(Of TargetInvocationException)(Function() m.Invoke(f, {t}))
             Assert.Equal("Enter a positive value", ex.InnerException.Message)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub CostCopyConvertedToAnotherCurrencyLeavesTheOriginal()
+        ' the cost form edits a copy of the project's costs; the copy shared the rate arrays, so
+        ' a currency change in the form (then Cancel) rescaled the project's wall and tieback rates
+        Dim C1 As New MOD_COST.COST
+        C1.CUR.CONV = 1.0
+        C1.C_WALL.SP_INST = {10.0, 20.0} : C1.C_WALL.SHP_MAT = {10.0, 20.0}
+        C1.C_WALL.SHP_INST = {10.0, 20.0} : C1.C_WALL.SCP_INST = {10.0, 20.0}
+        C1.C_TB.RC = {10.0, 20.0, 30.0} : C1.C_TB.SC = {10.0, 20.0, 30.0}
+        C1.C_TB.Strand_MAT = {10.0, 20.0, 30.0, 40.0}
+        Dim C2 As MOD_COST.COST
+        MOD_COST.Copy_Cost(C1, C2)
+        MOD_COST.Convert_Cost_Data_Currency(C2.CUR, New MOD_COST.Currency With {.CONV = 2.0}, C2, False)
+        Assert.Equal(80.0, C2.C_TB.Strand_MAT(3))
+        For Each a In {C1.C_WALL.SP_INST, C1.C_WALL.SHP_MAT, C1.C_WALL.SHP_INST, C1.C_WALL.SCP_INST, C1.C_TB.RC, C1.C_TB.SC, C1.C_TB.Strand_MAT}
+            Assert.Equal(10.0, a(0))
+        Next
     End Sub
 
     <Fact>

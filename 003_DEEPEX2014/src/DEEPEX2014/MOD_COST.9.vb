@@ -285,8 +285,11 @@ Partial Module MOD_COST
     End Sub
     Public Sub Copy_Cost(ByRef C1 As COST, ByRef C2 As COST)
 
-        ' These upper bounds match the indices used by the conversion and rounding routines: two
-        ' entries for the wall arrays, three for RC and SC, and four for Strand_MAT.
+        C2 = C1
+
+        ' The assignment above shares C1's arrays, so C2 gets arrays of its own holding C1's
+        ' values. These upper bounds match the indices used by the conversion and rounding
+        ' routines: two entries for the wall arrays, three for RC and SC, and four for Strand_MAT.
         ReDim C2.C_WALL.SP_INST(1)
         ReDim C2.C_WALL.SHP_MAT(1)
         ReDim C2.C_WALL.SHP_INST(1)
@@ -294,8 +297,13 @@ Partial Module MOD_COST
         ReDim C2.C_TB.RC(2)
         ReDim C2.C_TB.SC(2)
         ReDim C2.C_TB.Strand_MAT(3)
-
-        C2 = C1
+        C1.C_WALL.SP_INST.CopyTo(C2.C_WALL.SP_INST, 0)
+        C1.C_WALL.SHP_MAT.CopyTo(C2.C_WALL.SHP_MAT, 0)
+        C1.C_WALL.SHP_INST.CopyTo(C2.C_WALL.SHP_INST, 0)
+        C1.C_WALL.SCP_INST.CopyTo(C2.C_WALL.SCP_INST, 0)
+        C1.C_TB.RC.CopyTo(C2.C_TB.RC, 0)
+        C1.C_TB.SC.CopyTo(C2.C_TB.SC, 0)
+        C1.C_TB.Strand_MAT.CopyTo(C2.C_TB.Strand_MAT, 0)
 
     End Sub
 
