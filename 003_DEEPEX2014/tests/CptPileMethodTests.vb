@@ -2,7 +2,7 @@ Imports DEEPEX2014
 
 ''' <summary>
 ''' CPT pile methods (EC7 jetted-pile tip factor, Eslami and Fellenius soil profile in kPa, LCPC
-''' side group of a driven pile), run through the methods' own code.
+''' side group of a driven pile, GEC8 Bustamante screw-pile tip), run through the methods' own code.
 ''' </summary>
 Public Class CptPileMethodTests
 
@@ -20,6 +20,10 @@ Public Class CptPileMethodTests
         ' Eslami-Fellenius in kPa: fs 100 kPa and qe 5000 kPa (5 MPa) is profile IV, not V
         Dim EF As New MOD_CPT_Elsami_Fellenius.CPT_Elsami_Fellenious_Method
         Assert.Equal(MOD_CPT_Elsami_Fellenius.CPT_Elsami_Fellenious_Method.CPTprofiling_Clay_SiltySand_SandySilt, EF.SoilProfile(100, 5000, MyI))
+        ' GEC8's Bustamante screw-pile tip is 0.6 qc in any units: qc 100 tsf gives 60 tsf
+        Dim GEC8 As New MOD_CPT_FHWA_GEC8_Method.CPT_FHWA_GE8
+        MyI.UnitSystem = 1
+        Assert.Equal(60.0, GEC8.TipMethodsFS(MOD_CPT_FHWA_GEC8_Method.CPT_FHWA_GE8.TIP_Bustamante).CapMethods(0).ReturnVal(100.0, MyI), 6)
     End Sub
 
 End Class

@@ -394,7 +394,7 @@ Module MOD_CPT_PileMethods
             Dim C As New CPT_Equation_Parameters
 
             C.IsRelatedTo.Add(IsRelatedTo_qc)
-            C.IsDefinedPTS = True
+            C.UnitSystem = 2 'MPa
             C.alpha = 0.6
             CapMethods.Add(C)
         End Sub
