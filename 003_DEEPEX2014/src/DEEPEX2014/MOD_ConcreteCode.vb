@@ -1269,8 +1269,8 @@ Public Module MOD_ConcreteCode
                 spShear = 0.75 * hc
                 spShear = Min(Spk, spShear)
 
-                Dim fc As Double = SL.Fc * UnitConvert(MyI.UnitSystem - 1).Dx / UnitConvert(1).Dx
-                Dim fy As Double = SL.Fy * UnitConvert(MyI.UnitSystem - 1).Dx / UnitConvert(1).Dx
+                Dim fc As Double = SL.Fc * UnitConvert(MyI.UnitSystem - 1).fc / UnitConvert(1).fc
+                Dim fy As Double = SL.Fy * UnitConvert(MyI.UnitSystem - 1).fc / UnitConvert(1).fc
                 Dim Rhox As Double
 
                 ' Double division by zero does not throw. A zero Sh, Bf, H or fc gives Infinity or
@@ -1278,7 +1278,7 @@ Public Module MOD_ConcreteCode
                 ' such as a missing Rv lands in the catch.
                 Try
 
-                    Rhox = 0.08 * System.Math.Sqrt(fc) / SL.Fy
+                    Rhox = 0.08 * System.Math.Sqrt(fc) / fy
 
                     If Not IsCircular Then
                         'Denote maximum spacing to be between vertical link lines.
@@ -1361,8 +1361,8 @@ Public Module MOD_ConcreteCode
 
                 spShear = Spk
 
-                Dim fc As Double = SL.Fc * UnitConvert(MyI.UnitSystem - 1).Dx / UnitConvert(1).Dx
-                Dim fy As Double = SL.Fy * UnitConvert(MyI.UnitSystem - 1).Dx / UnitConvert(1).Dx
+                Dim fc As Double = SL.Fc * UnitConvert(MyI.UnitSystem - 1).fc / UnitConvert(1).fc
+                Dim fy As Double = SL.Fy * UnitConvert(MyI.UnitSystem - 1).fc / UnitConvert(1).fc
                 Dim ff As Double = SL.Tw
 
                 ' ff starts as the web width. Rectangular sections use H instead, and circular
@@ -1532,7 +1532,7 @@ Public Module MOD_ConcreteCode
                 MinB = 2.5 * SL.RTop(0).D
                 MinT = 2.5 * SL.RBot(0).D
 
-                Fy = SL.Fy * UnitConvert(MyI.UnitSystem - 1).Dx / UnitConvert(0).Dx
+                Fy = SL.Fy * UnitConvert(MyI.UnitSystem - 1).fc / UnitConvert(0).fc
                 Fy *= 1000 'in psi for formula
                 Dim conv As Double = UnitConvert(0).Dx / UnitConvert(MyI.UnitSystem - 1).Dx
                 If Not IsCircular Then
