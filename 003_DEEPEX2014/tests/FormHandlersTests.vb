@@ -441,6 +441,21 @@ Public Class FormHandlersTests
     End Sub
 
     <Fact>
+    Public Sub ACoordinateTypedAsCharactersTakesItsDecimalPoint()
+        ' "1", "2", ".", "5" through the character overload of the drawing's number entry
+        Dim f As New FormMainNew(0)
+        Dim check = GetType(FormMainNew).GetMethod("CheckIfKeyIsNUmber", {GetType(KeyPressEventArgs).MakeByRefType, GetType(Boolean)})
+        For Each c In "12.5"
+            check.Invoke(f, {New KeyPressEventArgs(c), True})
+        Next
+        Assert.Equal("12.5", CStr(M(f, "Numberstring")))
+        ' Backspace still takes the last character off
+        check.Invoke(f, {New KeyPressEventArgs(ChrW(8)), True})
+        Assert.Equal("12.", CStr(M(f, "Numberstring")))
+        f.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub AWallRightClickedInTheDrawingGoesIntoEveryStageFromItsMenu()
         ' File > New's wall is in no stage; a second stage as the Add stage command makes it. A right
         ' click on the drawn wall shows the general menu: All Stages > Activate puts it into both.

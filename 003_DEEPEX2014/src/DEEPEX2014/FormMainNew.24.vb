@@ -420,7 +420,7 @@ Partial Public Class FormMainNew
             alignmenttype = 1
         ElseIf KeyAscii = 76 Then
             alignmenttype = 0
-        ElseIf KeyAscii = 190 Then
+        ElseIf KeyAscii = 46 Then
             comasign = CartesianValues.Count - 0.5
             Numberstring &= "."
         ElseIf KeyAscii = 90 And controllpressed = True Then
@@ -432,7 +432,7 @@ Partial Public Class FormMainNew
             Else
                 coordinatesSelection = 0
             End If
-        ElseIf (KeyAscii = 46 Or KeyAscii = 8) And Numberstring.Length - 1 >= 0 Then
+        ElseIf (KeyAscii = 127 Or KeyAscii = 8) And Numberstring.Length - 1 >= 0 Then
             Numberstring = Numberstring.Substring(0, (Numberstring.Length - 1))
         End If
         If NumberPressed > -1 Then
