@@ -53,4 +53,35 @@ Public Class UtilityReportAndHddGraphTests
         Assert.Equal({0.0, 5.0, 17.0}, Enumerable.Range(0, 3).Select(Function(i) Math.Round(curve.Points(i).X, 9)).ToArray)
         Assert.Equal({1.0, 2.0, 3.0}, Enumerable.Range(0, 3).Select(Function(i) curve.Points(i).Y).ToArray)
     End Sub
+
+    <Fact>
+    Public Sub HddPlanDrawsTheSettlementToItsOwnMaximum()
+        ' a straight path 10 long along x, 20 px a unit: pMin 1000 and a settlement of 0.05 at
+        ' each point; the plan draws the largest settlement 100 px from the path
+        Dim o As New MOD_MicroTunnelHYDcalculator.HydFractureStageResults
+        For i = 0 To 2
+            Dim p As New MOD_MicroTunnelHYDcalculator.HYDfractureResultPoint With {.pMIN = 1000, .SettlementDX = 0.05}
+            p.PT.X = 5 * i
+            o.PT.Add(p)
+        Next
+        o.SetMaxValues()
+        Dim holder As New MOD_MicroTunnelHYDcalculator.HYDfractureStageResultHolder
+        holder.RES.Add(o)
+        Dim P3 As New MOD_3D_Project.Project3D_Deep With {.GeneralInfo = New MODprojectInfo.ProjectInformation}
+        P3.HDD_FractureResults.Add(holder)
+        If MOD_DrawDeepEX2D.DrawResultsSettings Is Nothing Then MOD_DesignSections.ResetResultDataSeriesSettings(MOD_DrawDeepEX2D.DrawResultsSettings, MOD_DrawDeepEX2D.DrawMyResults, 125, P3)
+        Dim views = MOD_DrawDeepEX2D.HYDfractureResultViewOptions
+        MOD_DrawDeepEX2D.HYDfractureResultViewOptions = New MOD_MicroTunnelHYDcalculator.HYDfractureViewResults With {.ViewSettlement = True}
+        Dim MyG As New MODgraphs.GraphSetting With {.ScaleX = 20, .ScaleY = 20}
+        Using bmp As New Drawing.Bitmap(300, 450), g = Drawing.Graphics.FromImage(bmp)
+            g.Clear(Drawing.Color.White)
+            MOD_3D_ProjectDraw.ProjectPlanDraw.DrawHDDresultsPlan(P3, 0, g, MyG, 50, 300)
+            MOD_DrawDeepEX2D.HYDfractureResultViewOptions = views
+            ' the path lies at y = 300; its settlement diagram reaches y = 400
+            Dim drawn = Function(y As Integer) Enumerable.Range(60, 180).Any(Function(x) bmp.GetPixel(x, y).ToArgb <> Drawing.Color.White.ToArgb)
+            Assert.True(drawn(350))
+            Assert.True(drawn(400))
+            Assert.False(drawn(420))
+        End Using
+    End Sub
 End Class

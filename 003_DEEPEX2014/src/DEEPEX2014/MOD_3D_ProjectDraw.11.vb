@@ -68,7 +68,7 @@ Partial Module MOD_3D_ProjectDraw
             Dim mxPull As Double = MOD_MicroTunnelHYDcalculator.HydFractureStageResults.ReturnMaxVal(IXpull, MyResultSet)
             If mxPull = 0 Then mxPull = 1
             Dim IXsett As New List(Of Int32)
-            IXsett.Add(6)
+            IXsett.Add(5)
             Dim mxSett As Double = MOD_MicroTunnelHYDcalculator.HydFractureStageResults.ReturnMaxVal(IXsett, MyResultSet)
             If mxSett = 0 Then mxSett = 1
             ' The negative sign draws pull force and settlement on the opposite side of the path

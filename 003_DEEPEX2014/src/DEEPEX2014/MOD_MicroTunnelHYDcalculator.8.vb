@@ -139,7 +139,7 @@ Partial Module MOD_MicroTunnelHYDcalculator
         ''' <summary>
         ''' Returns one maximum over every requested result code and every stage together, not one
         ''' per code. Codes follow the numbering in ReturnResultXY. Codes without a case here, such
-        ''' as 5, add nothing, and empty lists return 0.
+        ''' as 7, add nothing, and empty lists return 0.
         ''' </summary>
         Public Shared Function ReturnMaxVal(ByRef TYPERES As List(Of Integer), ByRef L As List(Of HydFractureStageResults)) As Double
             ReturnMaxVal = 0
@@ -167,6 +167,11 @@ Partial Module MOD_MicroTunnelHYDcalculator
                     Case 4
                         For Each t In L
                             ReturnMaxVal = Math.Max(ReturnMaxVal, t.PullForceMax)
+                        Next
+
+                    Case 5
+                        For Each t In L
+                            ReturnMaxVal = Math.Max(ReturnMaxVal, t.SettlementMax)
                         Next
 
                     Case 6
