@@ -295,6 +295,26 @@ Public Class FormHandlersTests
     End Sub
 
     <Fact>
+    Public Sub SurveyImportHasValuesForItsCallerOnlyAfterOk()
+        ' open and after Cancel the dialog has none (its caller then redraws nothing); after OK it has
+        If MySite Is Nothing Then MySite = New Saite()
+        Dim cancelled As Object = Nothing, confirmed As Object = Nothing
+        OpenDialog("FRM_TopoMonitoringImport",
+            Sub(f)
+                Assert.False(CBool(M(f, "GetVals")))
+                Click(M(f, "BTN_Cancel"))
+                cancelled = f
+            End Sub)
+        Assert.False(CBool(M(cancelled, "GetVals")))
+        OpenDialog("FRM_TopoMonitoringImport",
+            Sub(f)
+                Click(M(f, "BTN_Ok"))
+                confirmed = f
+            End Sub)
+        Assert.True(CBool(M(confirmed, "GetVals")))
+    End Sub
+
+    <Fact>
     Public Sub ADeletedCostCategoryRowLeavesTheGridShowingTheProfile()
         OpenDialog("FRM_BuildingDamageCostProfiles",
             Sub(f)

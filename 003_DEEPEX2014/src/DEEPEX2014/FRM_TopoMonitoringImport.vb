@@ -46,7 +46,6 @@ Public Class FRM_TopoMonitoringImport
 
     End Sub
     Private Sub FRM_TopoMonitoringImport_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        GetVals = True
         Me.Hide()
     End Sub
 
@@ -152,6 +151,7 @@ Public Class FRM_TopoMonitoringImport
         Else
         End If
 
+        GetVals = True
         Me.Hide()
     End Sub
 
