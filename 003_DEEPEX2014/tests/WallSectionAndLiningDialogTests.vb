@@ -1,8 +1,9 @@
 Imports DEEPEX2014
 
 ''' <summary>
-''' The wall section and lining dialogs that took a bad value or lost a name, and the FE soil form
-''' that read a decimal comma as a thousands separator.
+''' The wall section and lining dialogs that took a bad value or lost a name, the section
+''' reinforcement dialog's bar counts, and the FE soil form that read a decimal comma as a
+''' thousands separator.
 ''' </summary>
 Public Class WallSectionAndLiningDialogTests
 
@@ -67,5 +68,26 @@ Public Class WallSectionAndLiningDialogTests
                     Threading.Thread.CurrentThread.CurrentCulture = was
                 End Try
             End Sub, 1, soils, MOD_3D_Project.Project3D.DesignSections(0))
+    End Sub
+
+    <Fact>
+    Public Sub BarCountsTypedInTheReinforcementDialogSetTheLayerAreas()
+        ' layers of 2 bars; 4 top and 3 bottom bars typed and confirmed: each layer's steel area is
+        ' its new count times the bar area (it kept 2 bars' area)
+        Dim start As New FormHandlersTests()
+        Dim bar = MOD_Concrete.Rebars.First(Function(r) r.Ast > 0)
+        Dim sec As New MOD_ConcreteSections.ConcreteSection(0)
+        For Each L In {sec.RStop(0), sec.RSbot(0)}
+            L.R = bar : L.N = 2 : L.Ast = 2 * bar.Ast
+        Next
+        FormHandlersTests.OpenDialog("FRM_UserConcreteSection",
+            Sub(f)
+                Assert.True(FormHandlersTests.Enter(FormHandlersTests.M(f, "TXT_NRtop"), "4"))
+                Assert.True(FormHandlersTests.Enter(FormHandlersTests.M(f, "TXT_NRbot"), "3"))
+                FormHandlersTests.Click(FormHandlersTests.M(f, "BTNOk"))
+            End Sub, 0, 0, sec, True)
+        Assert.Equal(4.0, sec.RStop(0).N)
+        Assert.Equal(Math.Round(4 * bar.Ast, 3), sec.RStop(0).Ast, 6)
+        Assert.Equal(Math.Round(3 * bar.Ast, 3), sec.RSbot(0).Ast, 6)
     End Sub
 End Class

@@ -137,6 +137,7 @@ Partial Public Class FRM_UserConcreteSection
         ErrorProvider1.SetError(sender, "")
         Dim s As String = sender.text
         MyC1.RStop(0).N = sender.Text
+        MyC1.RStop(0).Ast = Math.Round(MyC1.RStop(0).N * MyC1.RStop(0).R.Ast, 3)
         ResetDetailedSection()
         Me.Invalidate()
 
@@ -147,6 +148,7 @@ Partial Public Class FRM_UserConcreteSection
         ErrorProvider1.SetError(sender, "")
         Dim s As String = sender.text
         MyC1.RSbot(0).N = sender.Text
+        MyC1.RSbot(0).Ast = Math.Round(MyC1.RSbot(0).N * MyC1.RSbot(0).R.Ast, 3)
         ResetDetailedSection()
         Me.Invalidate()
 
