@@ -54,6 +54,24 @@ Public Class TunnelAndUtilityDialogTests
     End Sub
 
     <Fact>
+    Public Sub LoadCombinationShowsAndStoresTheConventionalGlobalMultiplier()
+        ' a case using the global multiplier in conventional analysis opens with its box ticked and
+        ' its factor shown; unticked and confirmed, the case no longer uses it
+        Dim start As New FormHandlersTests()
+        Dim s As New MOD_SoilCodes.SoilCodeCase With {.UseGlobalMultiplierInLEM = True, .FS_EffectActionsLEM = 1.35}
+        FormHandlersTests.OpenDialog("FRM_UserLoadComb",
+            Sub(f)
+                Dim chk = CType(FormHandlersTests.M(f, "CHK_UseGlobalMultLEM"), CheckBox)
+                Assert.True(chk.Checked)
+                Assert.True(CType(FormHandlersTests.M(f, "PAN_FS_EffectActionsLEM"), Control).Visible)
+                chk.Checked = False
+                FormHandlersTests.Click(FormHandlersTests.M(f, "BTNOk"))
+            End Sub, s)
+        Assert.False(s.UseGlobalMultiplierInLEM)
+        Assert.Equal(1.35, s.FS_EffectActionsLEM)
+    End Sub
+
+    <Fact>
     Public Sub JointRotationKeepsItsValueWhenTheUnitIsSwitched()
         Dim start As New FormHandlersTests()
         Dim UD As New UtilityDamageClassification(False)

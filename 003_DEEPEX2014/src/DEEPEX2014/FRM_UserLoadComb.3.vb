@@ -38,6 +38,7 @@ Partial Public Class FRM_UserLoadComb
         TXT_F_DriveEarth.Text = s.F_DriveEarth
         CHK_UseWallFS.Checked = s.UseWallFS
         CHK_UseGlobalMultNL.Checked = s.UseGlobalMultiplierInParatie
+        CHK_UseGlobalMultLEM.Checked = s.UseGlobalMultiplierInLEM
         ' SelectedIndex must be -1 or a valid item index, or the combo throws
         ' ArgumentOutOfRangeException. Its items must therefore be loaded before this runs, in the
         ' order the mode values assume.

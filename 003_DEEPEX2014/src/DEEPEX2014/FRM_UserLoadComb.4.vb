@@ -33,6 +33,7 @@ Namespace DEEPEX2014
             s.F_DriveEarth = CDbl(TXT_F_DriveEarth.Text)
             s.UseWallFS = CHK_UseWallFS.Checked
             s.UseGlobalMultiplierInParatie = CHK_UseGlobalMultNL.Checked
+            s.UseGlobalMultiplierInLEM = CHK_UseGlobalMultLEM.Checked
             ' SelectedIndex is -1 when no mode is selected, and that -1 is stored unchanged.
             s.FEM_GlobalMultiplierMode = CBX_FEMmode.SelectedIndex
             s.FS_EffectActionsLEM = CDbl(TXT_FS_EffectActionsLEM.Text)
