@@ -157,7 +157,7 @@ Partial Module MOD_DeepCalculator
                             ' The search starts at the Rankine failure-plane width tan(45deg -
                             ' phi/2) * depth, measured from SurfaceR(0).X. This replaces the band
                             ' midpoint set just above.
-                            ActiveCx = MyST.SurfaceR(0).X + (myW.RES.EL(iLSur) - myW.RES.EL(Jeval)) * Math.Tan(Math.PI / 4 - (myW.SpLJ(Jeval).Fr(MyN) / 2))
+                            ActiveCx = MyST.SurfaceR(0).X + (myW.RES.EL(iLSur) - myW.RES.EL(Jeval)) * Math.Tan(Math.PI / 4 - (myW.SpRJ(Jeval).Fr(MyN) / 2))
                             ' The initial bracket is one tenth of the band width, and it replaces
                             ' the hWidth computed earlier.
                             hWidth = Math.Abs(RLmax - RLmin) / 10
@@ -272,6 +272,9 @@ Partial Module MOD_DeepCalculator
                                 cycles = cycles + 1
 
                             Loop
+                            ' L0 keeps the width of the best wedge from SurfaceR(0).X, for the check
+                            ' below and the limits of the next depth.
+                            L0 = xbest - MyST.SurfaceR(0).X
                             ' A depth is searched again with wider multipliers only when the
                             ' setting allows it and L0 equals |RLmax| to 6 decimals.
                             If Not MyST.WedgeSettings.WEDGE_ADJUST_FOR_LIMITS Then Exit Do
@@ -355,8 +358,9 @@ Partial Module MOD_DeepCalculator
                         End If
 
                         ' Before the search, L0 is set to the band centre. After the search it is
-                        ' replaced by xbest, so the next depth's limits use this depth's best x.
-                        L0 = myW.RES.x - (RLmax + RLmin) / 2
+                        ' replaced by the width of xbest from the wall x, so the next depth's
+                        ' limits use this depth's best wedge.
+                        L0 = (RLmax + RLmin) / 2
 
                         Dim ActiveCx As Double = (myW.RES.x - RLmax + myW.RES.x - RLmin) / 2
                         hWidth = Math.Abs(RLmax - RLmin) / 10
@@ -478,7 +482,7 @@ Partial Module MOD_DeepCalculator
 
                         Loop
 
-                        L0 = xbest
+                        L0 = myW.RES.x - xbest
                         ' Only the left-side branch copies the per-depth wedge force into PA.
                         PA(Jeval) = APA(Jeval)
                     Next Jeval
