@@ -48,6 +48,44 @@ Public Class ConventionalAnalysisTests
     End Sub
 
     <Fact>
+    Public Sub LineLoadReportSamplesThePressureAppliedWhereItIsLargest()
+        ' File > New's wall after Calc All; a line load 3 right of the wall, 2 below the top (Melan:
+        ' the pressure depends on Poisson's ratio), each node's element ends with v 0.2 (I) and 0.45
+        ' (J), as where two layers meet: the report's sample (with the sign of a load on the right) is
+        ' the pressure applied at the node where it is largest, for the horizontal-only pass of a
+        ' horizontal load and for a vertical load (it took the other end's ratio)
+        Dim DS = NewSection()
+        CalcAll(DS)
+        Dim ST = DS.Staging(0).S(0)
+        Dim W = DS.Staging(0).MyWall
+        Dim R = DS.Staging(0).Wres
+        For i = 0 To R.Nd
+            R.nPoissonI(i) = 0.2
+            R.nPoissonJ(i) = 0.45
+        Next
+        For Each horizontalOnly In {True, False}
+            Dim L As New MOD_LineLoads.LineLoad With {.IsActive = {True}, .IsSurface = False, .X = W.X + W.W + 3, .Z = {ST.SurfaceR(0).Y - 2},
+                                                       .Px = {If(horizontalOnly, 10.0, 0.0)}, .Pz = {If(horizontalOnly, 0.0, 10.0)}}
+            Dim xml As New MOD_XmlResults.MyXML_Result
+            MOD_DeepCalculator.Reset_Surcharges(0, R)
+            If horizontalOnly Then
+                MOD_DeepCalculator.Calculate_LineSurchargeOnlyHorizontalBase(0, R, ST, 0, DS, New MOD_SoilCodes.General_SoilCode(0), 0, "", 1, False, 1.0, False, xml, 0, Nothing, Nothing, W, Nothing, L, 0, 1.0, Nothing, Project3D)
+            Else
+                MOD_DeepCalculator.Calculate_LineSurcharge(0, R, ST, 0, DS, New MOD_SoilCodes.General_SoilCode(0), 0, "", 1, False, 1.0, False, xml, 0, Nothing, Nothing, W, Nothing, L, 0, 1.0, Nothing, Project3D)
+            End If
+            Dim applied = 0.0
+            For i = 0 To R.Nd
+                If Math.Abs(R.QpresI(i, 0)) > Math.Abs(applied) Then applied = R.QpresI(i, 0)
+                If Math.Abs(R.QpresJ(i, 0)) > Math.Abs(applied) Then applied = R.QpresJ(i, 0)
+            Next
+            Assert.True(applied < -0.1)
+            Dim row = xml.MyRow.Single(Function(t) t.Contains("applied on left direction"))
+            Dim reported = Double.Parse(Text.RegularExpressions.Regex.Match(row, "v='= (-?[0-9.]+)").Groups(1).Value, Globalization.CultureInfo.InvariantCulture)
+            Assert.Equal(applied, reported, 3)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub CaquotKeriselTableGivesThePassiveCoefficient()
         ' File > New's stages take Kp from the Caquot-Kerisel table (TXTdata\TABBUTEE_Table.TXT);
         ' the user switches wall friction on (as the ribbon's Caquot item does) at half the soil's

@@ -358,13 +358,13 @@ Partial Module MOD_DeepCalculator
                 zSur = MyL.Z(MyN) - MyW.RES.EL(y_pt)
 
                 If UseSecondOrderEquation = True Then
-                    nPoisson = MyW.nPoissonI(y_pt)
+                    nPoisson = MyW.nPoissonJ(y_pt)
                     ' The report values are recomputed without DIR and without the load factor.
                     ' The factor is applied next, and the sign is reported separately.
                     sigmaH = Math.Max(SH_LineLoad(Use_P_Px, Use_P_Pz, nPoisson, zSur, x1, LOADisSurface,
                                               tempDxDyBase, ActiveSurchargeLength, UseEquationsWithRigidity, MyL.ElasticityEquation, MyXML, DS.ProjectInfo), 0.0)
                 Else
-                    nPoisson = MyW.nPoissonJ(y_pt)
+                    nPoisson = MyW.nPoissonI(y_pt)
                     sigmaH = Math.Max(SH_LineLoad(Use_P_Px, Use_P_Pz, nPoisson, zSur, x1, LOADisSurface,
                                               tempDxDyBase, ActiveSurchargeLength, UseEquationsWithRigidity, MyL.ElasticityEquation, MyXML, DS.ProjectInfo), 0.0)
                 End If

@@ -154,13 +154,13 @@ SkipDS:
                 MyXML.Add_SimpleText("Sample surcharge calculations at maximum point for this load at El. " & Math.Round(MyW.RES.EL(MySpanQIndex), 3) & " " & DS.ProjectInfo.UnitL)
                 dIelementGP = MyL.Z(MyN) - MyW.RES.EL(MySpanQIndex)
                 If MaxQLGPB Then
-                    LB_Surface = MyW.nPoissonI(MySpanQIndex)
+                    LB_Surface = MyW.nPoissonJ(MySpanQIndex)
                     ' This block runs only for option 0, so MyL.ElasticityEquation matches the
                     ' equation used in the loop. The MyXML overload writes the working steps to
                     ' the report.
                     QLGP = Math.Max(SH_LineLoad(PxP0, PzP0, LB_Surface, dIelementGP, x, MyIsSurface, SurfaceElevation, X1, UseEquationsWithRigidity, MyL.ElasticityEquation, MyXML, DS.ProjectInfo), 0.0)
                 Else
-                    LB_Surface = MyW.nPoissonJ(MySpanQIndex)
+                    LB_Surface = MyW.nPoissonI(MySpanQIndex)
                     QLGP = Math.Max(SH_LineLoad(PxP0, PzP0, LB_Surface, dIelementGP, x, MyIsSurface, SurfaceElevation, X1, UseEquationsWithRigidity, MyL.ElasticityEquation, MyXML, DS.ProjectInfo), 0.0)
                 End If
                 If Not (LoadFactor = 1.0) Then
