@@ -26,6 +26,22 @@ Public Class LineLoadTests
     End Sub
 
     <Fact>
+    Public Sub ReportedPressureUsesTheEquationApplied()
+        ' a surface line load Pz 10, 3 from the wall, a point 4 below it, wall height 10 (m 0.3, n 0.4):
+        ' equation 3 (DB33) applies 4 x 10 x 0.09 x 0.4 / (pi x 10 x 0.25^2) = 0.7334, and the report
+        ' now gives it (it gave 0); equation 4 is applied as Terzaghi (2) and now reported so (it was
+        ' reported from Boussinesq, 0.3667)
+        Dim MyI As New MODprojectInfo.ProjectInformation
+        Dim d As Double = 0.0
+        Dim Applied = Function(eq As Integer) MOD_DeepCalculator.SH_LineLoad(0.0, 10.0, 0.3, 4.0, 3.0, True, d, 10.0, False, eq, MyI)
+        Dim Reported = Function(eq As Integer) MOD_DeepCalculator.SH_LineLoad(0.0, 10.0, 0.3, 4.0, 3.0, True, d, 10.0, False, eq, New MOD_XmlResults.MyXML_Result, MyI)
+        Assert.Equal(1.44 / (Math.PI * 0.625), Applied(3), 9)
+        Assert.Equal(Applied(3), Reported(3), 9)
+        Assert.Equal(Applied(2), Applied(4), 9)
+        Assert.Equal(Reported(2), Reported(4), 9)
+    End Sub
+
+    <Fact>
     Public Sub LinearLoadElevationsFollowTheLengthUnit()
         Dim L As New MOD_LineLoading.LinearLoad
         L.z1 = -2

@@ -30,15 +30,17 @@ Partial Module MOD_DeepCalculator
         Dim superscripts() As String, powertypes() As String, postfix() As String
         Dim numPrefix() As String, denPrefix() As String
 
-        ' Values 1, 2 and 3 jump straight to a method label and skip the IsSurface and
-        ' UseHwallEquationB tests. Any other value, including 0, lets those flags choose the
-        ' method. A jump made while IsSurface is False still ends at BoussinesqSubTerm with RI at
-        ' 0.
+        ' Values 1 to 4 jump straight to a method label and skip the IsSurface and
+        ' UseHwallEquationB tests, 4 to Terzaghi as in the overload without a report. Any other
+        ' value, including 0, lets those flags choose the method. A jump made while IsSurface is
+        ' False still ends at BoussinesqSubTerm with RI at 0.
         If OptEquationApproach > 0 Then
             Select Case OptEquationApproach
                 Case 1
                     GoTo BoussinesqApproach
                 Case 2
+                    GoTo TerzaghiApproach
+                Case 4
                     GoTo TerzaghiApproach
                 Case 3
                     GoTo ChineseApproach
@@ -123,19 +125,22 @@ TerzaghiApproach:
                 ' jump.
                 GoTo BoussinesqSubTerm
 
-' This block only fills the report label arrays and does not assign MyQ1. MyQ1 therefore keeps
-' whatever value it had when this label was reached.
+' This block gives MyQ1 the DB33 value that the pressure applied to the wall uses, at or below
+' the load with a positive DX, and writes it to the report.
 ChineseApproach:
                 'based on DB 33 appedix Wall In smi 4, distributed surcharge was not considered. (checked with excel with rewrite force distribution)
                 '  the z is direction upward, length measured from surface to tie position
+                If (DZ >= 0) And (DX > 0) Then MyQ1 = SH_LineLoad_ChinaDB33_T1008_2014(MyPZ, v, DZ, DX, IsSurface, d, Hwall, 2)
+                MyXML.Add_SimpleText("Calculate horizontal surcharge from DB33/T 1008-2014 equations that use wall height:")
                 ReDim namings(2), subscripts(2), suscripts2(3), superscripts(2), powertypes(3), postfix(3), numPrefix(2), denPrefix(3)
-                namings(0) = "1.28 P" : subscripts(0) = "z"
+                namings(0) = "4 P" : subscripts(0) = "z"
                 namings(1) = "n"
                 namings(2) = "m" : superscripts(2) = "2"
-                postfix(0) = "H" : powertypes(0) = "wall"
+                postfix(0) = GREEK_PI + " H" : powertypes(0) = "wall"
                 postfix(1) = "(m" : suscripts2(1) = "2"
                 postfix(2) = "+ n" : suscripts2(2) = "2"
                 postfix(3) = ")" : suscripts2(3) = "2"
+                MyXML.Add_FractionGeneric("Produced surcharge q", "h", numPrefix, namings, subscripts, superscripts, denPrefix, postfix, powertypes, suscripts2, Math.Round(MyQ1, 3), MyI.UnitS)
 
             End If
 
