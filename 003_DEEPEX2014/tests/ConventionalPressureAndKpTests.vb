@@ -60,6 +60,19 @@ Public Class ConventionalPressureAndKpTests
     End Sub
 
     <Fact>
+    Public Sub AdaptiveApparentRampsWithoutSupportsSpanTheCut()
+        ' a stage with no supports at all, cut from 10 to 2: as when no support lies in the cut, the
+        ' top support is taken at the excavation and the bottom one at the top, so the ramps from
+        ' supports (type 1) are those from H (type 0); they were at elevation 0, 0
+        Dim ELsp1, ELspN As Double
+        Dim nSP As Integer = -1
+        MOD_DeepCalculator.GetTopBottomSupportElevations(New List(Of MOD_Supports.Support), 0, 0, ELsp1, ELspN, 2.0, 10.0, nSP)
+        Assert.Equal(2.0, ELsp1)
+        Assert.Equal(10.0, ELspN)
+        Assert.Equal(-1, nSP)
+    End Sub
+
+    <Fact>
     Public Sub LineLoadNearerTheUpperNodeGoesThereTimesTheSpacing()
         ' nodes every 1 from 10 down to 0, spacing 2; a 10 line load at 7.8 lies nearer node 2 (EL 8):
         ' node 2 gets 10 x 2 = 20 (it went to node 3 at EL 7)

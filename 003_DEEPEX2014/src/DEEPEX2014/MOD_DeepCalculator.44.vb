@@ -112,7 +112,7 @@ Partial Module MOD_DeepCalculator
         '****************************************************************************
         Dim ELsp1 As Double
         Dim ELspN As Double
-        ' With an empty SP the sub exits early, and ELsp1 and ELspN keep their default of 0.
+        ' With no support between ELexc and ELtop, ELsp1 is ELexc and ELspN is ELtop.
         Call GetTopBottomSupportElevations(SP, MyN, Windex, ELsp1, ELspN, ELexc, ELtop, nSP)
 
         '** How far away from the bottom support is the maximum pressure?  Since it is relative
@@ -517,13 +517,13 @@ Partial Module MOD_DeepCalculator
         '** Get the Elevations of the top and bottom support so we know which pressures to disregard in
         '** the triangular pressure diagram.
         '****************************************************************************************
-        If SP.Count = 0 Then Exit Sub
-
-        ' The bounds start inverted so that if no support qualifies, type 1 gives HTH = (ELtop -
-        ' ELexc)*HsupTop = H*HsupTop, the same as type 0.
+        ' The bounds start inverted so that if no support qualifies, or there are none, type 1
+        ' gives HTH = (ELtop - ELexc)*HsupTop = H*HsupTop, the same as type 0.
         ELsp1 = ELexc
         ELspN = ELtop
         nSP = -1
+        If SP.Count = 0 Then Exit Sub
+
         ' An exception stops the scan, and the outputs keep what was found so far.
         Try
             Dim I As Integer
