@@ -23,6 +23,31 @@ Public Class WaleAndWallDialogTests
     End Sub
 
     <Fact>
+    Public Sub WaleConcreteModulusFollowsTheStrengthInTheProjectUnits()
+        ' a concrete wale: the 4 ksi material picked in US units gives the material's own E (3605 ksi);
+        ' 30 MPa picked in SI units gives 25927 MPa (ConcreteE takes ksi)
+        Dim start As New FormHandlersTests()
+        Dim P3 = MOD_3D_Project.Project3D
+        FormHandlersTests.OpenDialog("FRM_WaleSections",
+            Sub(f)
+                CType(FormHandlersTests.M(f, "CBX_ConcMat"), ComboBox).SelectedIndex = 1
+                Assert.Equal(P3.Concrete(1).E, CDbl(FormHandlersTests.M(f, "WS")(0).SL.E))
+            End Sub, 0)
+        P3.GeneralInfo.UnitSystem = 2
+        P3.DesignSections(0).MyInfo.UnitSystem = 2
+        Try
+            FormHandlersTests.OpenDialog("FRM_WaleSections",
+                Sub(f)
+                    Dim fc = CType(FormHandlersTests.M(f, "CBX_Fc"), ComboBox)
+                    fc.SelectedIndex = fc.Items.IndexOf(30)
+                    Assert.Equal(25927.0, CDbl(FormHandlersTests.M(f, "WS")(0).SL.E))
+                End Sub, 0)
+        Finally
+            start = New FormHandlersTests()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub WaleSupportTickingHydraulicWithoutHydraulicWalersDoesNotThrow()
         Dim start As New FormHandlersTests()
         Assert.Empty(MOD_3D_Project.Project3D.HydraulicWalers)

@@ -136,14 +136,13 @@ Partial Public Class FRM_WaleSections
         If i >= 0 Then
             If Project3D.DesignSections(0).MyInfo.UnitSystem = US.SI Then
                 WS(i).SL.Fc = myFC
-                WS(i).SL.E = Math.Round(ConcreteE(WS(i).SL.Fc), 0)
+                WS(i).SL.E = Math.Round(ConcreteE(WS(i).SL.Fc * (0.145)) / (0.145), 0)
             End If
             If Project3D.DesignSections(0).MyInfo.UnitSystem = US.USC Then
                 WS(i).SL.Fc = myFC
-                ' In US units ConcreteE is given Fc × 0.145 and its result is divided by 0.145.
-                ' For example, Fc = 4 calls ConcreteE(0.58), and E = ConcreteE(0.58) / 0.145,
-                ' rounded to a whole number.
-                WS(i).SL.E = Math.Round(ConcreteE(WS(i).SL.Fc * (0.145)) / (0.145), 0)
+                ' ConcreteE takes ksi, so US units pass Fc unchanged; SI passes MPa × 0.145 and
+                ' divides the result by 0.145. For example, Fc = 4 ksi gives E = 3605 ksi.
+                WS(i).SL.E = Math.Round(ConcreteE(WS(i).SL.Fc), 0)
             End If
             ' The wale keeps its own copy of Fc, which must match SL.Fc.
             WS(i).Fc = WS(i).SL.Fc
@@ -194,11 +193,11 @@ Partial Public Class FRM_WaleSections
                 myFC = CBX_Fc.SelectedItem
                 If Project3D.DesignSections(0).MyInfo.UnitSystem = US.SI Then
                     WS(j).SL.Fc = myFC
-                    WS(j).SL.E = Math.Round(ConcreteE(WS(j).SL.Fc), 0)
+                    WS(j).SL.E = Math.Round(ConcreteE(WS(j).SL.Fc * (0.145)) / (0.145), 0)
                 End If
                 If Project3D.DesignSections(0).MyInfo.UnitSystem = US.USC Then
                     WS(j).SL.Fc = myFC
-                    WS(j).SL.E = Math.Round(ConcreteE(WS(j).SL.Fc * (0.145)) / (0.145), 0)
+                    WS(j).SL.E = Math.Round(ConcreteE(WS(j).SL.Fc), 0)
                 End If
                 WS(j).Fc = WS(j).SL.Fc
             Catch ex As Exception
