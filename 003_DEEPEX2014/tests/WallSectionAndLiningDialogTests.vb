@@ -3,7 +3,7 @@ Imports DEEPEX2014
 ''' <summary>
 ''' The wall section and lining dialogs that took a bad value or lost a name, the section
 ''' reinforcement dialog's bar counts, and the FE soil form that read a decimal comma as a
-''' thousands separator.
+''' thousands separator or wrote another model's value.
 ''' </summary>
 Public Class WallSectionAndLiningDialogTests
 
@@ -49,6 +49,30 @@ Public Class WallSectionAndLiningDialogTests
         Finally
             F2.Dispose()
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub SmallStrainMaterialLineCarriesItsOwnFailureRatio()
+        ' the small-strain model with its failure ratio set to 0.7 (the hardening model's box keeps
+        ' the soil's 0.9): the drained and undrained lines written for the engine carry 0.7
+        Dim start As New FormHandlersTests()
+        Dim soils = FormHandlersTests.M(New SoilData(0, 1, False), "MySoils")
+        FormHandlersTests.OpenDialog("FRM_femSoilMaterials",
+            Sub(f)
+                FormHandlersTests.M(f, "CHK_useAutomaticModel").Checked = False
+                FormHandlersTests.M(f, "CBX_modeltype").SelectedIndex = 3
+                FormHandlersTests.M(f, "TXT_HSSMALL_RF").Text = "0.7"
+                FormHandlersTests.M(f, "TXT_HSSMALL_SU").Text = "1"
+                Dim ms As New IO.MemoryStream
+                Using w As New IO.StreamWriter(ms)
+                    f.GetType.GetMethod("recordMaterial").Invoke(f, {False, w})
+                    f.GetType.GetMethod("recordMaterial").Invoke(f, {True, w})
+                End Using
+                Dim lines = Text.Encoding.UTF8.GetString(ms.ToArray).Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+                Assert.StartsWith("HardeningSmallOpt", lines(0))
+                Assert.EndsWith(" 0.7 drained ", lines(0))
+                Assert.Contains(" 0.7 undrained ", lines(1))
+            End Sub, 1, soils, MOD_3D_Project.Project3D.DesignSections(0))
     End Sub
 
     <Fact>

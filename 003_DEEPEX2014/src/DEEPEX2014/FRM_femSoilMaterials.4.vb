@@ -61,9 +61,9 @@ Partial Friend Class FRM_femSoilMaterials
                 Dim Kw As Double = 300 * (0.495 - TXT_HSSMALL_VUR.Text) * Eoed / (1 + TXT_HSSMALL_VUR.Text)
                 ' This model writes 0.1 for phi and psi when undrained, not the 0.01 the other
                 ' models use.
-                outputfile.WriteLine("HardeningSmallOpt" & " " & 1 & " " & TXT_HSSMALL_E50.Text & " " & TXT_HSSMALL_EUR.Text & " " & TXT_HSSMALL_E0.Text & " " & TXT_HSSMALL_g7.Text & " " & TXT_HSSMALL_M.Text & " " & TXT_HSSMALL_PREF.Text & " " & TXT_HSSMALL_VUR.Text & " " & (TXT_HSSMALL_SU.Text * DS.ProjectInfo.ConvC) & " " & 0.1 & " " & 0.1 & " " & TXT_SH_RF.Text & " " & "undrained " & Kw)
+                outputfile.WriteLine("HardeningSmallOpt" & " " & 1 & " " & TXT_HSSMALL_E50.Text & " " & TXT_HSSMALL_EUR.Text & " " & TXT_HSSMALL_E0.Text & " " & TXT_HSSMALL_g7.Text & " " & TXT_HSSMALL_M.Text & " " & TXT_HSSMALL_PREF.Text & " " & TXT_HSSMALL_VUR.Text & " " & (TXT_HSSMALL_SU.Text * DS.ProjectInfo.ConvC) & " " & 0.1 & " " & 0.1 & " " & TXT_HSSMALL_RF.Text & " " & "undrained " & Kw)
             Else
-                outputfile.WriteLine("HardeningSmallOpt" & " " & 1 & " " & TXT_HSSMALL_E50.Text & " " & TXT_HSSMALL_EUR.Text & " " & TXT_HSSMALL_E0.Text & " " & TXT_HSSMALL_g7.Text & " " & TXT_HSSMALL_M.Text & " " & TXT_HSSMALL_PREF.Text & " " & TXT_HSSMALL_VUR.Text & " " & (TXT_HSSMALL_C.Text * DS.ProjectInfo.ConvC) & " " & TXT_HSSMALL_PHI.Text & " " & TXT_HSSMALL_PSI.Text & " " & TXT_SH_RF.Text & " " & "drained ")
+                outputfile.WriteLine("HardeningSmallOpt" & " " & 1 & " " & TXT_HSSMALL_E50.Text & " " & TXT_HSSMALL_EUR.Text & " " & TXT_HSSMALL_E0.Text & " " & TXT_HSSMALL_g7.Text & " " & TXT_HSSMALL_M.Text & " " & TXT_HSSMALL_PREF.Text & " " & TXT_HSSMALL_VUR.Text & " " & (TXT_HSSMALL_C.Text * DS.ProjectInfo.ConvC) & " " & TXT_HSSMALL_PHI.Text & " " & TXT_HSSMALL_PSI.Text & " " & TXT_HSSMALL_RF.Text & " " & "drained ")
             End If
         ElseIf TAB_modelSelection.SelectedIndex = 4 Then 'Hoek-Brown 
             Dim mu As Double = 0.5
