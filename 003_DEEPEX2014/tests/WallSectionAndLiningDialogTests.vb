@@ -1,9 +1,9 @@
 Imports DEEPEX2014
 
 ''' <summary>
-''' The wall section and lining dialogs that took a bad value or lost a name, the section
-''' reinforcement dialog's bar counts, and the FE soil form that read a decimal comma as a
-''' thousands separator or wrote another model's value.
+''' The wall section and lining dialogs that took a bad value, lost a name or refused a named
+''' pick, the section reinforcement dialog's bar counts, and the FE soil form that read a decimal
+''' comma as a thousands separator or wrote another model's value.
 ''' </summary>
 Public Class WallSectionAndLiningDialogTests
 
@@ -47,6 +47,34 @@ Public Class WallSectionAndLiningDialogTests
             G.SelectedItem = G.Items(0)
             Assert.Equal(pages, CInt(M("TABCL_sections").TabPages.Count))
         Finally
+            F2.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SteelRibLaggingPicksAreKeptWithoutANumberMessage()
+        ' a steel rib lining: a timber, a lagging position and an unbraced length option picked and
+        ' left are kept in the lining, and no "Use numerical value." message shows (their texts are names)
+        Dim start As New FormHandlersTests()
+        Dim T = GetType(DeepMainElegant).Assembly.GetType("DEEPEX2014.FRM_liningSections")
+        Dim F2 As Form = Activator.CreateInstance(T, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance, Nothing, {0}, Nothing)
+        F2.Show()
+        FormHandlersTests.Boxes.Clear()
+        Dim closer = FormHandlersTests.CloseMessageBoxes()
+        Try
+            Dim M = Function(n As String) FormHandlersTests.M(F2, n)
+            ' the selected lining made a steel rib lining (the lagging boxes are filled at the start)
+            Dim Lin As New steelRibClassLining("Ribs")
+            M("liningstemp")(CInt(M("LST").SelectedIndex)) = Lin
+            For Each pick In {("CBX_MatTimber", 3), ("CBX_LagPos", 1), ("CBX_LengthRib", 1)}
+                Dim cb As ComboBox = M(pick.Item1)
+                Assert.True(FormHandlersTests.Enter(cb, CStr(cb.Items(pick.Item2))))
+                Assert.Equal(pick.Item2, cb.SelectedIndex)
+            Next
+            Assert.Empty(FormHandlersTests.Boxes)
+            Assert.Equal({3, 1, 1}, {CInt(Lin.lag.TimberMat_Index), CInt(Lin.LagPosition), CInt(Lin.UnbracedLengthType)})
+        Finally
+            closer.Dispose()
             F2.Dispose()
         End Try
     End Sub

@@ -319,10 +319,9 @@ Partial Friend Class FRM_liningSections
         updateGraphics()
     End Sub
     ''' <summary>
-    ''' The same numeric check runs on the combo boxes listed here, so their text must be a
-    ''' non-negative number or it is reset to 0.
+    ''' The text of each box listed here must be a non-negative number or it is reset to 0.
     ''' </summary>
-    Private Sub TXT_ribYc_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TXT_AngleRib.Validated, TXT_ribYc.Validated, TXT_RibS.Validated, TXT_Luy.Validated, TXT_Lux.Validated, TXT_Lub.Validated, CBX_LengthRib.Validated, CBX_MatTimber.Validated, TXT_Tlagging.Validated, CBX_LagPos.Validated
+    Private Sub TXT_ribYc_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TXT_AngleRib.Validated, TXT_ribYc.Validated, TXT_RibS.Validated, TXT_Luy.Validated, TXT_Lux.Validated, TXT_Lub.Validated, TXT_Tlagging.Validated
         If Not IsNumeric(sender.text) Then
             MsgBox("Use numerical value.")
             sender.text = 0
@@ -340,7 +339,7 @@ Partial Friend Class FRM_liningSections
         liningstemp(LST.SelectedIndex).CalculatePropertieS()
         updateGraphics()
     End Sub
-    Private Sub cbx_rib_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CBX_ribMat.Validated
+    Private Sub cbx_rib_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CBX_ribMat.Validated, CBX_LengthRib.Validated, CBX_MatTimber.Validated, CBX_LagPos.Validated
         If liningstemp(LST.SelectedIndex).type = 0 Then
             loadFormToSectionRib(liningstemp(LST.SelectedIndex))
         ElseIf liningstemp(LST.SelectedIndex).type = 5 Then
