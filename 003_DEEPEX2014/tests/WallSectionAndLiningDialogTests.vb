@@ -73,6 +73,12 @@ Public Class WallSectionAndLiningDialogTests
             Next
             Assert.Empty(FormHandlersTests.Boxes)
             Assert.Equal({3, 1, 1}, {CInt(Lin.lag.TimberMat_Index), CInt(Lin.LagPosition), CInt(Lin.UnbracedLengthType)})
+            ' a concrete lining with ribs: the rib steel picked by its name is kept as its index
+            Dim RCL As New reinforcedConcreteLining("Ribbed")
+            M("liningstemp")(CInt(M("LST").SelectedIndex)) = RCL
+            Dim rm As ComboBox = M("CBX_ribMat")
+            Assert.True(FormHandlersTests.Enter(rm, CStr(rm.Items(1))))
+            Assert.Equal(1, RCL.steelribid)
         Finally
             closer.Dispose()
             F2.Dispose()

@@ -37,9 +37,8 @@ Partial Friend Class FRM_liningSections
         TXT_RibS.Text = liningsectionew.Srib
         CBX_SteelSection.Text = liningsectionew.rib.BM.DES
         liningsectionew.calculateStyp()
-        ' The material id is shown as combo text, and loadformToSectionRib reads it back with
-        ' CInt, so the text must stay an integer.
-        CBX_ribMat.Text = liningsectionew.steelribid
+        ' The material id is the index of the steel in the combo, as loadformToSectionRib reads it back.
+        CBX_ribMat.SelectedIndex = liningsectionew.steelribid
     End Sub
 
 
@@ -50,7 +49,7 @@ Partial Friend Class FRM_liningSections
         liningsectionew.rib.BM.Rotation = CDbl(TXT_AngleRib.Text)
         liningsectionew.rib.x = TXT_ribYc.Text
         liningsectionew.Srib = TXT_RibS.Text
-        liningsectionew.steelribid = CInt(CBX_ribMat.Text)
+        liningsectionew.steelribid = CBX_ribMat.SelectedIndex
     End Sub
 
     Public Sub loadformToSectionSteelRibClassLining(ByRef liningsectionew As steelRibClassLining)
