@@ -2,8 +2,8 @@ Imports DEEPEX2014
 
 ''' <summary>
 ''' The effective area of a helical plate, the share of a footing's load on a slice whose base rises
-''' to the right, a blank line in an ABIM import file and the stress check of a strut with a
-''' capacity profile.
+''' to the right, a blank line in an ABIM import file, the stress check of a strut with a
+''' capacity profile and the torque rating capacity of a helical anchor.
 ''' </summary>
 Public Class HelicalPlateAndStrutCapacityTests
 
@@ -48,6 +48,20 @@ Public Class HelicalPlateAndStrutCapacityTests
         Dim BM As New MOD_SteelBeams.Beam_Check With {.StressCheck = 0.9, .Pa = 1000}
         H.CheckAgainstRatedStrengths(BM, True, 10.0, True, New BeamLoad With {.P = 900})
         Assert.Equal(0.9, BM.StressCheck, 9)
+    End Sub
+
+    <Fact>
+    Public Sub TorqueRatingCapacityIsReturnedAsTheUltimate()
+        ' kT 10 x rating 4 = 40, capped by three plates of Qs 10 at 30; with a bearing factor of 2
+        ' the design value is 15 (the ultimate came back 0, so the anchor had no capacity)
+        If MOD_Concrete.Rebars Is Nothing Then ReDim MOD_Concrete.Rebars(0)
+        Dim H As New MOD_Helical.Helical_Anchor With {.UseTorqueRatingMethod = True, .kT = 10, .TorqueRating = 4, .Nhelix = 3}
+        H.MyPlates(0).Qs = 10
+        Dim DS As New DesignSection With {.ProjectInfo = New MODprojectInfo.ProjectInformation With {.ConvDX = 1.0}}
+        Dim QDES As Double
+        Dim Pult = H.Helical_GEOCAP(0, Nothing, Nothing, H, Nothing, H.MyTB, Nothing, Nothing, Nothing, 1, Nothing, Nothing, DS, 2.0, 2.0, QDES, False, False, Nothing, Nothing)
+        Assert.Equal(30.0, Pult, 9)
+        Assert.Equal(15.0, QDES, 9)
     End Sub
 
 End Class

@@ -196,6 +196,7 @@ Partial Module MOD_Helical
             If TB.UserGeoCap Then
                 CAPGEO = TB.FmaxGEO
                 CAPGEOTIP = TB.FmaxGEO
+                RES = CAPGEO
                 CS = " User geotech capacity"
                 GoTo L99
             End If
@@ -214,6 +215,7 @@ Partial Module MOD_Helical
                     Next
                 End If
                 CAPGEO = Min(CAPGEO, tempTOT)    'RITORNA IL VALORE MINIMO AL Fmax della vite
+                RES = CAPGEO
                 QDES = CAPGEO / GammaBearing
                 GoTo L99
 
