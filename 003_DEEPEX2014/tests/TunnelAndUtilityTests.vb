@@ -5,7 +5,8 @@ Imports DEEPEX2014.MOD_UtilityDamageClassification
 ''' Tunnel sections and instances (flat-roofed horseshoe, circular section with an initial lining,
 ''' tunnel data saved and opened under different decimal separators, the stiffness stage that
 ''' applies), the project's undo and redo, unit converters between systems, the modified Van
-''' Genuchten retention curve, utility damage and cost profiles, and vertical profiles.
+''' Genuchten retention curve, utility damage and cost profiles, vertical profiles, and the tags of
+''' new geotechnical sections.
 ''' </summary>
 Public Class TunnelAndUtilityTests
 
@@ -154,6 +155,19 @@ Public Class TunnelAndUtilityTests
         VerticalAlignmentLine.SetLineElevations(col.Segment)
         Assert.Equal(8, a.PT2.POS.Z, 9)
         Assert.Equal("ST: 0 to 120", col.GetNamePos)
+    End Sub
+
+    <Fact>
+    Public Sub EachNewGeotechSectionGetsItsOwnTag()
+        ' two sections made one after the other, as the tunnel wizard and the plan's cross section
+        ' make them: each is found again by its own tag (both were tagged "0", so the second tag
+        ' found the first section)
+        Dim P3 As New MOD_3D_Project.Project3D_Deep
+        For Each n In {"A", "B"}
+            P3.GeoSections.Add(New MOD_CrossSectionPlan.CrossSectionPlan(P3.GetNextGeoSectionTag()) With {.Name = n})
+        Next
+        Assert.Equal("GEOS_0", P3.GeoSections(0).Tag)
+        Assert.Equal("B", MOD_CrossSectionPlan.CrossSectionPlan.GetFromTag(P3.GeoSections(1).Tag, P3.GeoSections).Name)
     End Sub
 
 End Class

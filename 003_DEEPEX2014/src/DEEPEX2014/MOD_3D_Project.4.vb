@@ -385,9 +385,9 @@ Partial Module MOD_3D_Project
             Return RES
         End Function
 
-        Public Function GetNextGeoSectionTag() As Integer
+        Public Function GetNextGeoSectionTag() As String
             Dim tag = "GEOS_" & GetNextAvailableGeoSectionIndex()
-
+            Return tag
         End Function
 
         Public Sub SetBoringCounters()
