@@ -1,7 +1,8 @@
 Imports DEEPEX2014
 
 ''' <summary>
-''' The 3D wizard's caterpillar arcs, strut prestress from the model and the world perimeter resize.
+''' The 3D wizard's caterpillar arcs, strut prestress from the model, the world perimeter resize and
+''' the unified deck slab.
 ''' </summary>
 Public Class CaterpillarArcAndPerimeterTests
 
@@ -81,6 +82,66 @@ Public Class CaterpillarArcAndPerimeterTests
         Assert.Equal(10.0, NV(0).X)
         Assert.Equal(5.0, NV(0).Y)
         Assert.Equal(0.0, NN(2).X)
+    End Sub
+
+    ''' <summary>A project with two deck beams 10 long and 5 apart, on nodes 0-1 and 2-3, and
+    ''' one perimeter that is not theirs.</summary>
+    Private Shared Function TwoDeckBeams() As MOD_3D_Project.Project3D_Deep
+        Dim P3 As New MOD_3D_Project.Project3D_Deep
+        Dim X() As Double = {0, 10, 0, 10}, Y() As Double = {0, 0, 5, 5}
+        For i = 0 To 3
+            P3.NODES.Add(New NODE(True) With {.X = X(i), .Y = Y(i)})
+        Next
+        P3.Struts3D.Add(New Strut3DD With {.N1 = 0, .N2 = 1, .IsActive = {True}})
+        P3.Struts3D.Add(New Strut3DD With {.N1 = 2, .N2 = 3, .IsActive = {True}})
+        P3.Perimeters3D.Add(New MOD_Perimeters3D.Perimeter3D(True))
+        Return P3
+    End Function
+
+    <Fact>
+    Public Sub UnifiedDeckSlabTakesThePerimeterAlreadyOnTheBeamEnds()
+        ' a perimeter on the four beam ends, in the order the slab goes round them: the slab is
+        ' put on it (a second perimeter was made on the same corners)
+        Dim P3 = TwoDeckBeams()
+        Dim per As New MOD_Perimeters3D.Perimeter3D(True)
+        For Each i In {0, 2, 3, 1}
+            per.AddNode(i, P3.NODES(i).TAG, False)
+        Next
+        P3.Perimeters3D.Add(per)
+        WizardDeepEX3D.GenerateUnifiedDeckSlab(0, 0, 1, P3, 1, 0.0)
+        Assert.Equal(2, P3.Perimeters3D.Count)
+        Assert.Equal(1, P3.Slabs3D.Single().PER_Index)
+        Assert.Equal(1, P3.Slabs3D.Single().SL_Index)
+    End Sub
+
+    <Fact>
+    Public Sub UnifiedDeckSlabOnANewPerimeterHasTheChosenSection()
+        ' no perimeter on the beam ends: a new one is made, and the slab has slab section 1 as
+        ' chosen (it had section 0)
+        Dim P3 = TwoDeckBeams()
+        WizardDeepEX3D.GenerateUnifiedDeckSlab(0, 0, 1, P3, 1, 0.0)
+        Assert.Equal(2, P3.Perimeters3D.Count)
+        Assert.Equal(1, P3.Slabs3D.Single().PER_Index)
+        Assert.Equal(1, P3.Slabs3D.Single().SL_Index)
+    End Sub
+
+    <Fact>
+    Public Sub ContinuousSlabOnGeneratedDeckBeamsHasTheChosenSection()
+        ' File > New's plan, a 30 x 30 wall perimeter: deck beams 5 apart between its left and
+        ' right wall segments, then a continuous slab on them with slab section 1, as the plan's
+        ' deck beam command makes them (the beams gave no corner, so the slab stopped on an index
+        ' error)
+        Dim start As New FormHandlersTests()
+        Dim P = MOD_3D_Project.Project3D
+        MOD_Draw2DPlan.SetDefault3D(P.DesignSections(0), P)
+        P.InitializeFromProject()
+        Dim I0 = P.Struts3D.Count - 1
+        WizardDeepEX3D.GenerateDeckBeams(P, 0, 0, 0, 2, 5.0, 0, 0, 0)
+        Dim I1 = P.Struts3D.Count - 1
+        Dim nSlabs = P.Slabs3D.Count
+        WizardDeepEX3D.GenerateUnifiedDeckSlab(0, I0 + 1, I1, P, 1, 0.0)
+        Assert.Equal(nSlabs + 1, P.Slabs3D.Count)
+        Assert.Equal(1, P.Slabs3D.Last().SL_Index)
     End Sub
 
 End Class

@@ -41,9 +41,10 @@ Partial Module MOD_3D_Wizard
             Dim i As Integer
             'start with the  ith row
             For i = iS1 To iS2
-                ' Only corner-type struts give rectangle corners; if none lies in the range, Pts
-                ' stays empty and Pts(0) below fails.
-                If P3.Struts3D(i).GENERALTYPE = MODELEMENT.CORRE_STRUT_3D Then
+                ' Only corner-type struts and deck beams (general type 5, as GenerateDeckBeams
+                ' makes them) give rectangle corners; if none lies in the range, Pts stays empty
+                ' and Pts(0) below fails.
+                If P3.Struts3D(i).GENERALTYPE = MODELEMENT.CORRE_STRUT_3D Or P3.Struts3D(i).GENERALTYPE = 5 Then
                     'get the nodes
                     Dim STX As List(Of NODE) = P3.Struts3D(i).GetStartEndNodes(MyN, P3.NODES, P3.GeneralInfo, P3.WaleSegments, False, P3, False, False)
                     Pts.Add(STX(0))
@@ -56,7 +57,7 @@ Partial Module MOD_3D_Wizard
             Dim i_OUTER_2 As Integer = Pts.Count - 1       'the end of the outer row
 
             For i = iS2 To iS1 Step -1
-                If P3.Struts3D(i).GENERALTYPE = MODELEMENT.CORRE_STRUT_3D Then
+                If P3.Struts3D(i).GENERALTYPE = MODELEMENT.CORRE_STRUT_3D Or P3.Struts3D(i).GENERALTYPE = 5 Then
                     'get the nodes
                     Dim STX As List(Of NODE) = P3.Struts3D(i).GetStartEndNodes(MyN, P3.NODES, P3.GeneralInfo, P3.WaleSegments, False, P3, False, False)
                     Pts.Add(STX(1))
@@ -91,9 +92,10 @@ Partial Module MOD_3D_Wizard
             Dim i1 As Integer
             Dim ip As Integer
             For i1 = 0 To PLAN_PTS.Count - 1
+                PlanMatch = False
                 For ip = 0 To P3.NODES.Count - 1
-                    If NodesMatchPlan(PLAN_PTS(i1), P3.NODES(ip), False) = False Then
-                        PlanMatch = False
+                    If NodesMatchPlan(PLAN_PTS(i1), P3.NODES(ip), False) = True Then
+                        PlanMatch = True
                         Exit For
                     End If
                 Next
@@ -199,6 +201,7 @@ Partial Module MOD_3D_Wizard
                 NEWSL.PER_Index = P3.Perimeters3D.Count - 1
                 PLAN_PER.IsOpen = False
                 NEWSL.ConnectionType = Slab3D.ConnectionType_Pinned
+                NEWSL.SL_Index = SEC
                 NEWSL.Z = Pts(0).Z
                 NEWSL.Allign = SLAB_ALLIGNMENT.MIDDLE
                 P3.Slabs3D.Add(NEWSL)
