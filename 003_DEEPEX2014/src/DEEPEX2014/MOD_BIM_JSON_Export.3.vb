@@ -85,6 +85,7 @@ Partial Module MOD_BIM_JSON_Export
             strutIds.Clear()
             StrutProfiles.Clear()
             ConnectorProfiles.Clear()
+            ConcreteProfiles.Clear()
 
 
             ' Fresh builders here mean no profile text from an earlier export is written again.

@@ -51,11 +51,11 @@ Partial Module MOD_BIM_JSON_Export
 
                     CreateTBeamConcreteProfile(concreteSection, entityId, convDX, MyProfileContentStorage, ReverseSection:=True)
 
-                Case 4
-                    ' No profile created for this section type
+                Case 4 ' Circular
+                    CreateCircularConcreteProfile(concreteSection, entityId, convDX, MyProfileContentStorage)
 
-                Case 7
-                    ' No profile created for this section type
+                Case 7 ' Circular hollow
+                    CreateCircularHollowConcreteProfile(concreteSection, entityId, convDX, MyProfileContentStorage)
 
                 Case Else ' Default to rectangular
                     ' NOTE: Not adding comments for generated entities to simplify instance comparison

@@ -325,6 +325,7 @@ Partial Module MOD_BIM_JSON_Export
             ' These are cleared so profile ids from a previous export are not reused with entity
             ' numbers that no longer exist.
             WaleProfiles.Clear()
+            ConcreteProfiles.Clear()
             WalerProfileContentStorage = New System.Text.StringBuilder()
             WalerAssemblies.Clear()
 
