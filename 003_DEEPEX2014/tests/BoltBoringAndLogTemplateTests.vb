@@ -1,7 +1,8 @@
 Imports DEEPEX2014
 
 ''' <summary>
-''' Bolt checks, boring units, basement walls on a slab, borehole log templates.
+''' Bolt checks, boring units, basement walls on a slab, borehole log templates and their
+''' consolidation fields.
 ''' </summary>
 Public Class BoltBoringAndLogTemplateTests
 
@@ -44,6 +45,18 @@ Public Class BoltBoringAndLogTemplateTests
         Dim R = T.RescaleTemplate(2.0, 2.0, True)
         Assert.Equal(16.0F, R.Columns(0).MyFont.Size)
         Assert.Equal(16.0F, R.Columns(0).HeaderFont.Size)
+    End Sub
+
+    <Fact>
+    Public Sub LogTemplateFinalSaturationShowsTheFinalOne()
+        ' a consolidation test with 85 % saturation at the start and 100 % at the end (the final
+        ' field showed 85)
+        Dim gt As New MOD_GeotechTest.GeotechTest
+        gt.RawData.Add(New MOD_ConsolidationTests.ConsolidationRawData With {.SaturationInitial = 85, .SaturationFinal = 100})
+        Dim T As New MOD_BoreholeLogTemplate.AdjustableText With {
+            .TextType = MOD_BoreholeLogTemplate.AdjustableText.TYPE_GEOTECH_TEST_RAWDATA,
+            .TextSubType = MOD_BoreholeLogTemplate.AdjustableText.RAWDATA_CONSOLIDATION_SAMPLE_SATURATION_FINAL}
+        Assert.Equal("100", T.ReturnText(Nothing, Nothing, New MODprojectInfo.ProjectInformation, 1, 1, gt))
     End Sub
 
 End Class

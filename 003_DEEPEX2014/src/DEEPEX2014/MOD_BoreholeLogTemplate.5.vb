@@ -305,7 +305,7 @@ Partial Module MOD_BoreholeLogTemplate
                                 Case RAWDATA_CONSOLIDATION_SAMPLE_GAMMA_DRY_FINAL
                                     Return Math.Round(rd.Dry_Density_After, MyI.RoundF + 1).ToString
                                 Case RAWDATA_CONSOLIDATION_SAMPLE_SATURATION_FINAL
-                                    Return Math.Round(rd.SaturationInitial, 2).ToString
+                                    Return Math.Round(rd.SaturationFinal, 2).ToString
                                 Case RAWDATA_CONSOLIDATION_SAMPLE_po
                                     If Not rd.Po Is Nothing Then
                                         Dim val = CDbl(rd.Po)
