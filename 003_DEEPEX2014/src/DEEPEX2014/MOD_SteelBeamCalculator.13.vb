@@ -243,7 +243,15 @@ Partial Module MOD_SteelBeamCalculator
         Public Function AASHTO_9TH_PE_TB_FTB_EQ_6_9_4_1_3_2(ByRef S As SteelBeam, ByRef MyB As Beam_Check, ByRef MyI As ProjectInformation, ByRef MyCalc As MyXML_Result) As Double
             Dim Pex = Euler_Buckling_Load(S.E, S.Ixx, MyB.Lx * MyB.Kx, MyI, MyCalc, "e.x", "x", "xx", "P")
             Dim Pey = Euler_Buckling_Load(S.E, S.Iyy, MyB.Ly * MyB.Ky, MyI, MyCalc, "e.y", "y", "yy", "P")
+            ' ro is the shear-center offset xo from the centroid. A threaded rod has its shear center
+            ' at the centroid (0). A channel has the centroid and the shear center on either side of
+            ' its web line (thin-walled, b' = bf - tw/2 and h = D - tf).
             Dim ro As Double
+            If S.Type = SteelShape.Channel Then
+                Dim bw As Double = S.bf - S.tw / 2
+                Dim h As Double = S.D - S.tf
+                ro = bw ^ 2 * S.tf / (2 * bw * S.tf + h * S.tw) + 3 * bw ^ 2 * S.tf / (6 * bw * S.tf + h * S.tw)
+            End If
             Dim ro2 As Double = ro ^ 2 + (S.Ixx + S.Iyy) / S.A
             Dim Pez As Double = AASHTO_9TH_Pez_6_9_4_1_3_5(S, S.Fy, MyI, MyB, MyCalc, ro2)
             Dim Ho As Double = 1 - ro ^ 2 / ro2
