@@ -3,7 +3,8 @@ Imports DEEPEX2014
 
 ''' <summary>
 ''' Combined checks and capacities of the steel beam calculator: ASD interaction, LRFD 2nd
-''' edition moment capacities, BS 5950 biaxial bending and the Eurocode interaction factors.
+''' edition moment capacities, BS 5950 biaxial bending and the Eurocode interaction factors (kzy
+''' with CmLT taken from Cb).
 ''' </summary>
 Public Class SteelBeamCheckTests
 
@@ -99,6 +100,24 @@ Public Class SteelBeamCheckTests
         Calc("EC7_Interaction_Factor_Kii_Method2_Torsion", a)
         ' kzz = Cmz (1 + 1.4 x 0.2) = 0.6 x 1.28
         Assert.InRange(CDbl(a(13)), 0.768 - 0.000001, 0.768 + 0.000001)
+    End Sub
+
+    <Fact>
+    Public Sub EurocodeKzyOfTorsionallyWeakSectionsTakesCmLTFromCb()
+        Dim MyI As New MODprojectInfo.ProjectInformation
+        MODprojectInfo.ResetProjectInfo(MyI, 2)
+        Dim S As New MOD_SteelBeams.SteelBeam
+        S.Type = 0
+        Dim B As New MOD_SteelBeams.Beam_Check
+        B.Cb = 0.85 : B.CmX = 0.9 : B.CmY = 0.6
+        ' Ned / (Xz NrK / gM1) = 0.2, LamdaZ 1, CmLT = Cb: class 3 kzy = 1 - 0.05 x 0.2 / (0.85 - 0.25)
+        Dim a() As Object = {S, B, 3, 355.0, MyI, 100.0, 1000.0, 0.5, 0.5, 1.0, 1.0, 1.0, 0.0, 0.0, 0.0, 0.0, New MOD_XmlResults.MyXML_Result}
+        Calc("EC7_Interaction_Factor_Kii_Method2_Torsion", a)
+        Assert.InRange(CDbl(a(14)), 1 - 0.01 / 0.6 - 0.000001, 1 - 0.01 / 0.6 + 0.000001)
+        ' class 1: kzy = 1 - 0.1 x 0.2 / 0.6 (not above 1 from CmLT = 0)
+        a(2) = 1
+        Calc("EC7_Interaction_Factor_Kii_Method2_Torsion", a)
+        Assert.InRange(CDbl(a(14)), 1 - 0.02 / 0.6 - 0.000001, 1 - 0.02 / 0.6 + 0.000001)
     End Sub
 
     <Fact>

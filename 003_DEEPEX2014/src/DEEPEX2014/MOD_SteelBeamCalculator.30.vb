@@ -30,7 +30,7 @@ Partial Module MOD_SteelBeamCalculator
             'finished
             Dim cmy As Double = B.CmX ' use CMx in bending about X
             Dim cmz As Double = B.CmY ' use CMy in bending about Y (different from NZ)
-            Dim cmLT As Double
+            Dim cmLT As Double = B.Cb ' Cb serves as CmLT, as in the IS 800 KLT factor
 
             Select Case SectionClass
                 Case 3, 4
