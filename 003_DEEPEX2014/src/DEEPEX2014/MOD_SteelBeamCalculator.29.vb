@@ -44,9 +44,10 @@ Partial Module MOD_SteelBeamCalculator
             Dim AlphaLT As Double = EC7_LateralTorsional_ImperfectionFactor_AlphaLT(BuckCurve)
             MyCalc.Add_SimpleEqual("Based on lateral torsional buckling curve for " & GREEK_Lamda & "0 , imperfection factor " & GREEK_ALPHA, "LT", Math.Round(AlphaLT, 3), " Table 6.3")
 
-            Dim Ber As Double
-            Dim C1 As Double = 0.79 - 0.21 * Ber + 0.36 * (Ber - 0.33) * Ned / Nc
-            MyCalc.Add_OneParameterMergeTwoParameterFraction("C", "m0", "0.79 - 0.21" & GREEK_PSI, "", "+", "0.36(" & GREEK_PSI & " - 0.33) N", "ed", "N", "cri", Math.Round(C1, 3), " Table A.2")
+            ' Lamda0 of Table A.1 is the slenderness under uniform moment, psi = 1 in Table A.2.
+            Dim Ber As Double = 1
+            Dim C1 As Double = 0.79 + 0.21 * Ber + 0.36 * (Ber - 0.33) * Ned / Nc
+            MyCalc.Add_OneParameterMergeTwoParameterFraction("C", "m0", "0.79 + 0.21" & GREEK_PSI, "", "+", "0.36(" & GREEK_PSI & " - 0.33) N", "ed", "N", "cri", Math.Round(C1, 3), " Table A.2")
 
             ' Mcr is found with C1 already applied, so C1 must be computed first.
             Dim Mcr As Double = EC7_Mcr_ElasticCritMoment_LateralTorsionalBuckling(S, MyFy, MyI, B, C1, MyCalc)
