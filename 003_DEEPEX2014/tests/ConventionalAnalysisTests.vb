@@ -3,7 +3,8 @@ Imports DEEPEX2014
 ''' <summary>
 ''' The conventional (limit-equilibrium) analysis of File > New's project as Calc All runs it
 ''' (DeepCalculator.CalculateALLnew), with the wall installed in the first stage and the loads and
-''' methods a user picks; checked against the hand formulas.
+''' methods a user picks (German EAB's trapezoid between Ka and Ko among them); checked against the
+''' hand formulas.
 ''' </summary>
 Public Class ConventionalAnalysisTests
 
@@ -197,5 +198,32 @@ Public Class ConventionalAnalysisTests
         Dim hand = (2 * sides + Qn * t) / Pline
         Assert.InRange(hand, 1.69, 1.70)
         Assert.InRange(SL.FSpanel(k), hand * 0.999, hand * 1.001)
+    End Sub
+    <Fact>
+    Public Sub GermanEabBetweenKaAndKoPlacesTheStagesTrapezoid()
+        ' File > New's dry sand cut 12 ft in a second stage with a strut 1 ft down, driven by German
+        ' EAB with pressures between Ka and Ko (method 3) and top and bottom ramps of 0.25 H (3 ft):
+        ' the pressure rises from 0 at the top to its full value 3 ft down (the ramps were lost: a
+        ' rectangle of F / H = 0.3)
+        Dim DS = NewSection()
+        DeepCommandCenter.AddStageDS(DS, Project3D)
+        DeepCommandCenter.ExcavateRight(DS, 12.0, 1, Project3D)
+        Dim ST = DS.Staging(0).S(1)
+        ST.BaseWallIsActive = True
+        ST.Water.Z = -100 : ST.Water.Zexc = -100
+        DeepCommandCenter.AddStrut(Project3D, DS, 0, 1, 0, 1.0, True, False)
+        DeepCommandCenter.Apply_CalculationMethod(1078, DS, 0, 1, 1)
+        ST.Drive_AdaptiveApparent_PressureMethod = 3
+        ST.Drive_KaKoRat = 0.5
+        ST.Drive_AdaptiveApparent_HtriangType = 0
+        ST.Drive_AdaptiveApparent_HsupTop = 0.25
+        ST.Drive_AdaptiveApparent_HsupBot = 0.25
+        CalcAll(DS)
+        Dim R = DS.Staging(0).Wres
+        Dim top = ST.SurfaceL(ST.SurfaceL.GetUpperBound(0)).Y
+        Dim P = Function(depth As Double) R.SpLI(Array.IndexOf(R.RES.EL, top - depth)).R(1)
+        ' F = 0.5 x 0.12 x 12^2 x (Ka + Ko) / 2 = 3.6 (Ka 1/3, Ko 0.5); q = 2F / (2H - 3 - 3) = 0.4
+        Assert.Equal(0.4, P(6), 3)
+        Assert.Equal(0.2, P(1.5), 3)
     End Sub
 End Class

@@ -697,9 +697,19 @@ Public Class EABmethods
 
 
     Private Sub SetApparentBetweenKaKo(ByRef MyW As WallResults, ByRef Windex As Integer, ByRef MySide As Integer, ByRef MyN As Integer, ByRef DS As DesignSection, ByRef ST As Stage, ByRef tempECHO As String, ByRef UseSingleAlpha As Boolean, ByRef AlphaSurDR As Double, ByRef MyXML As MyXML_Result)
-        Dim H, F, PSur, XEL_Top, XEL_Bot As Double
-        Dim iExc, iSur As Integer
-        Call SetExcavationLevelsAndIndexes(ST, MyW, 0.0#, 0.0#, H, MySide, iSur, iExc)
+        Dim H, F, PSur, XEL_Top, XEL_Bot, ELexc, ELtop, ELsp1, ELspN As Double
+        Dim iExc, iSur, nSP As Integer
+        Call SetExcavationLevelsAndIndexes(ST, MyW, ELexc, ELtop, H, MySide, iSur, iExc)
+        ' The top and bottom ramp lengths are the stage's, as Drive_AdaptiveAparent takes them.
+        Call GetTopBottomSupportElevations(DS.Supports, MyN, Windex, ELsp1, ELspN, ELexc, ELtop, nSP)
+        Select Case ST.Drive_AdaptiveApparent_HtriangType
+            Case 0
+                XEL_Top = H * ST.Drive_AdaptiveApparent_HsupTop
+                XEL_Bot = H * ST.Drive_AdaptiveApparent_HsupBot
+            Case 1
+                XEL_Top = (ELtop - ELsp1) * ST.Drive_AdaptiveApparent_HsupTop
+                XEL_Bot = (ELspN - ELexc) * ST.Drive_AdaptiveApparent_HsupBot
+        End Select
         'Define F above excavation, max. apparent pressure, diagram above excavation
 
         F = Integrate_PressuresR(MyW, MyN, 0, iExc, MySide)
