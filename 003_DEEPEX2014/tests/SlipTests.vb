@@ -269,6 +269,24 @@ Public Class SlipTests
     End Sub
 
     <Fact>
+    Public Sub GraphContainerLast180And365DaysCoverTheirDays()
+        ' A monitoring graph set in its dialog to "Last 180 days", then to "Last 365 days": the
+        ' window starts that many days before the day it ends on.
+        Dim start As New FormHandlersTests()
+        Dim d As New Date(2024, 6, 30)
+        For Each days In {180, 365}
+            Dim G As New GraphContainer
+            FormHandlersTests.OpenDialog("FRM_GraphContainer",
+                Sub(f)
+                    Dim cbx = CType(FormHandlersTests.M(f, "CBX_TimeType"), ComboBox)
+                    cbx.SelectedIndex = cbx.Items.IndexOf("Last " & days & " days")
+                    FormHandlersTests.Click(FormHandlersTests.M(f, "BTN_Ok"))
+                End Sub, G, MOD_3D_Project.Project3D.GeneralInfo)
+            Assert.Equal(d.AddDays(-days), G.GetStartDate(d, d))
+        Next
+    End Sub
+
+    <Fact>
     Public Sub SmallStrainStiffnessOnLevelGround()
         ' Level ground (0) on both sides, the wall active over 10 and a settlement of 0.03: strain
         ' 4/3 x 0.03 / 10 = 0.004, so an HS-small soil (Go 100000, g70 0.0002, v 0.3) has

@@ -40,8 +40,8 @@ Public Module MOD_GraphContainer
         Public Const DateRange_Last30 As Integer = 2
         Public Const DateRange_Last60 As Integer = 3
         Public Const DateRange_Last90 As Integer = 4
-        Public Const DateRange_Last180 As Integer = 4
-        Public Const DateRange_Last365 As Integer = 5
+        Public Const DateRange_Last180 As Integer = 5
+        Public Const DateRange_Last365 As Integer = 6
 
         Public MyDate1 As Date 'starting date already will be exported
         Public MyDate2 As Date
@@ -74,6 +74,8 @@ Public Module MOD_GraphContainer
                     DaysToSubtract = 60
                 Case DateRange_Last90
                     DaysToSubtract = 90
+                Case DateRange_Last180
+                    DaysToSubtract = 180
                 Case DateRange_Last365
                     DaysToSubtract = 365
             End Select
