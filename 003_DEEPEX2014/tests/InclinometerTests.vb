@@ -4,7 +4,8 @@ Imports DEEPEX2014.MOD_InclinoViewer
 ''' <summary>
 ''' The inclinometer job (SiteMaster): readings processed against their base reading, readings
 ''' sorted by date, zone time graphs, the instrument's and the site's stored settings, and the
-''' spiral and transpose corrections read from the probe makers' files and kept in the site folder.
+''' spiral and transpose corrections read from the probe makers' files and kept in the site folder,
+''' and the scale of a viewer's check sum plot.
 ''' </summary>
 Public Class InclinometerTests
 
@@ -28,6 +29,21 @@ Public Class InclinometerTests
         IO.Directory.CreateDirectory(D)
         Return D
     End Function
+
+    <Fact>
+    Public Sub ACheckSumViewerIsScaledToTheCheckSums()
+        ' a viewer 400 wide showing the check sums A (graph type 5) of a reading whose check sums
+        ' run 10 to 40: a quarter of the width (100 px) spans 0 to 40, 2.5 px a unit
+        Dim I As New Inclino
+        Dim R = NewReading(4, 1, New Date(2024, 1, 1))
+        R.Va = {10.0, 20.0, 30.0, 40.0}
+        I.Readings = {R}
+        Dim G As New MODgraphs.GraphSetting
+        Using b As New Drawing.Bitmap(400, 400), gr = Drawing.Graphics.FromImage(b)
+            Call New InclinoViewer().Draw(gr, New Date(2024, 2, 1), 0, 0, 400.0, True, 5, G, I)
+        End Using
+        Assert.Equal(2.5, G.ScaleX)
+    End Sub
 
     <Fact>
     Public Sub ReadingsAreProcessedWithAnEmptySlotInTheList()

@@ -156,7 +156,7 @@ Partial Module MOD_InclinoViewer ' *********************************************
                             Header = iN1.Name & " Cum. A"
 
                         Case 5
-                            ScaleX = Math.Abs(iN1.Readings(i1).Mean_A) - Math.Abs(iN1.Readings(i1).Mean_A)
+                            ScaleX = Math.Max(iN1.Readings(i1).Va.Max(), 0) - Math.Min(iN1.Readings(i1).Va.Min(), 0)
                             Header = iN1.Name & " CHK. A"
 
 

@@ -507,13 +507,14 @@ Public Module MOD_Sections
                     Dim ScalX As Double, MyRemark As String
                     ScalX = Width / 4 : MyRemark = ""
                     ' The horizontal range comes from the first zone: cumulative A by default,
-                    ' rotation A for types 1 and 7, Da for type 6.
+                    ' rotation A for types 1 and 7, Da for type 6; type 5 spans the reading's
+                    ' check sums from 0.
                     ScalX = iN1.MyZones(0).CumA_Max - iN1.MyZones(0).CumA_Min
                     Select Case TYP_GR
                         Case 0
                             MyRemark = iN1.Name & " Cum. A"
                         Case 5
-                            ScalX = Abs(iN1.Readings(iRead).Mean_A) - Abs(iN1.Readings(iRead).Mean_A)
+                            ScalX = Max(iN1.Readings(iRead).Va.Max(), 0) - Min(iN1.Readings(iRead).Va.Min(), 0)
                             MyRemark = iN1.Name & " CHK. A"
                         Case 3
                             MyRemark = iN1.Name & " DIF. A"
