@@ -455,9 +455,6 @@ Partial Public Class DrawDeepEX2D
         Dim eParams As New System.Drawing.Imaging.EncoderParameters(1)
         eParams.Param(0) = New System.Drawing.Imaging.EncoderParameter(encoder, 18L)
 
-        ' Save the first image
-        img1.Save(outputFilePath, gifEncoder, eParams)
-
         ' Create parameters for saving the rest of the images
         Dim DT As Object = frameDelay / 10
         Dim eParams2 As Byte() = {&H21, &HFF, &HB, &H4E, &H45, &H54, &H53, &H43, &H41, &H50, &H45, &H32, &H2E, &H30, &H3, &H1, &H0, &H0, &H0}
@@ -470,12 +467,21 @@ Partial Public Class DrawDeepEX2D
         delay_ext(4) = DT And &HFF ' delay 0
         delay_ext(5) = (DT >> 8) And &HFF ' delay 1
 
+        ' The encoder takes no raw GIF blocks: it writes the loop count (bytes 16-17 of the
+        ' application block, 0 = endless) and the frame delays (one 4-byte entry a frame, in
+        ' 1/100 s) from these property items of the first image, so they are set before it is saved.
+        img1.SetPropertyItem(GifPropertyItem(&H5101, 3, {eParams2(16), eParams2(17)}))
+        Dim delays(4 * imageFilePaths.Count - 1) As Byte
+        For i As Integer = 0 To imageFilePaths.Count - 1
+            delays(4 * i) = delay_ext(4) : delays(4 * i + 1) = delay_ext(5)
+        Next
+        img1.SetPropertyItem(GifPropertyItem(&H5100, 4, delays))
+
+        ' Save the first image
+        img1.Save(outputFilePath, gifEncoder, eParams)
 
         ' Add the other images
-        img1.SaveAdd(EncoderParametersFromBytes(eParams2))
-
         For i As Integer = 1 To imageFilePaths.Count - 1
-            img1.SaveAdd(EncoderParametersFromBytes(delay_ext))
             Dim img As Image = Image.FromFile(imageFilePaths(i))
 
             eParams.Param(0) = New System.Drawing.Imaging.EncoderParameter(encoder, 21L)
@@ -554,6 +560,13 @@ Partial Public Class DrawDeepEX2D
         Dim result As New System.Drawing.Imaging.EncoderParameters(1)
         result.Param(0) = p
         Return result
+    End Function
+
+    Private Shared Function GifPropertyItem(id As Integer, type As Short, value As Byte()) As System.Drawing.Imaging.PropertyItem
+        ' PropertyItem has no public constructor.
+        Dim p = CType(System.Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(System.Drawing.Imaging.PropertyItem)), System.Drawing.Imaging.PropertyItem)
+        p.Id = id : p.Type = type : p.Len = value.Length : p.Value = value
+        Return p
     End Function
 
     Public Shared Function GetEncoderInfo(mimeType As String) As System.Drawing.Imaging.ImageCodecInfo
