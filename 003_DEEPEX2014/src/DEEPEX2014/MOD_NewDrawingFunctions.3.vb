@@ -59,16 +59,16 @@ Partial Module MOD_NewDrawingFunctions
                 'draw layers
                 If Not DS.Staging(0).MyWall.WallType = 7 Then
                     ' Crib walls (type 7) pass RT_Wal as an extra argument.
-                    DrawLayers_SPRITE(MyGraphics, DS.Stages(DS.StageCur), DS.Staging(0).MyWall, DS.GlobalXY, DS.MyInfo, StartPixelX, StartPixelX, DS.BoringIndex, DP, P3)
+                    DrawLayers_SPRITE(MyGraphics, DS.Stages(DS.StageCur), DS.Staging(0).MyWall, DS.GlobalXY, DS.MyInfo, StartPixelX, StartPixelY, DS.BoringIndex, DP, P3)
                 Else
-                    DrawLayers_SPRITE(MyGraphics, DS.Stages(DS.StageCur), DS.Staging(0).MyWall, DS.GlobalXY, DS.MyInfo, StartPixelX, StartPixelX, DS.BoringIndex, DS.Staging(0).RT_Wal, DP, P3)
+                    DrawLayers_SPRITE(MyGraphics, DS.Stages(DS.StageCur), DS.Staging(0).MyWall, DS.GlobalXY, DS.MyInfo, StartPixelX, StartPixelY, DS.BoringIndex, DS.Staging(0).RT_Wal, DP, P3)
                 End If
                 ' The right wall's layers are drawn only when UseRightWall is set.
                 If DS.UseRightWall Then
                     If Not DS.Staging(1).MyWall.WallType = 7 Then
-                        DrawLayers_SPRITE(MyGraphics, DS.Staging(1).S(DS.StageCur), DS.Staging(1).MyWall, DS.GlobalXY, DS.MyInfo, StartPixelX, StartPixelX, DS.BoringIndex, DP, P3)
+                        DrawLayers_SPRITE(MyGraphics, DS.Staging(1).S(DS.StageCur), DS.Staging(1).MyWall, DS.GlobalXY, DS.MyInfo, StartPixelX, StartPixelY, DS.BoringIndex, DP, P3)
                     Else 'crib wall
-                        DrawLayers_SPRITE(MyGraphics, DS.Staging(1).S(DS.StageCur), DS.Staging(1).MyWall, DS.GlobalXY, DS.MyInfo, StartPixelX, StartPixelX, DS.BoringIndex, DS.Staging(1).RT_Wal, DP, P3)
+                        DrawLayers_SPRITE(MyGraphics, DS.Staging(1).S(DS.StageCur), DS.Staging(1).MyWall, DS.GlobalXY, DS.MyInfo, StartPixelX, StartPixelY, DS.BoringIndex, DS.Staging(1).RT_Wal, DP, P3)
                     End If
                 End If
             Case 4
@@ -143,15 +143,15 @@ Partial Module MOD_NewDrawingFunctions
                     DrawLineLoad_SPRITE(NewGraphics, DS.LineLoads(0), DS.StageCur, DS.GlobalXY, DS.ProjectInfo, ScaleDrawing, DP, StartPixelX, StartPixelY)
                 Case 3
                     If Not DS.Staging(0).MyWall.WallType = 7 Then
-                        DrawLayers_SPRITE(NewGraphics, DS.Stages(DS.StageCur), DS.Staging(0).MyWall, DS.GlobalXY, DS.MyInfo, StartPixelX, StartPixelX, DS.BoringIndex, DP, P3)
+                        DrawLayers_SPRITE(NewGraphics, DS.Stages(DS.StageCur), DS.Staging(0).MyWall, DS.GlobalXY, DS.MyInfo, StartPixelX, StartPixelY, DS.BoringIndex, DP, P3)
                     Else
-                        DrawLayers_SPRITE(NewGraphics, DS.Stages(DS.StageCur), DS.Staging(0).MyWall, DS.GlobalXY, DS.MyInfo, StartPixelX, StartPixelX, DS.BoringIndex, DS.Staging(0).RT_Wal, DP, P3)
+                        DrawLayers_SPRITE(NewGraphics, DS.Stages(DS.StageCur), DS.Staging(0).MyWall, DS.GlobalXY, DS.MyInfo, StartPixelX, StartPixelY, DS.BoringIndex, DS.Staging(0).RT_Wal, DP, P3)
                     End If
                     If DS.UseRightWall Then
                         If Not DS.Staging(1).MyWall.WallType = 7 Then
-                            DrawLayers_SPRITE(NewGraphics, DS.Staging(1).S(DS.StageCur), DS.Staging(1).MyWall, DS.GlobalXY, DS.MyInfo, StartPixelX, StartPixelX, DS.BoringIndex, DP, P3)
+                            DrawLayers_SPRITE(NewGraphics, DS.Staging(1).S(DS.StageCur), DS.Staging(1).MyWall, DS.GlobalXY, DS.MyInfo, StartPixelX, StartPixelY, DS.BoringIndex, DP, P3)
                         Else 'crib wall
-                            DrawLayers_SPRITE(NewGraphics, DS.Staging(1).S(DS.StageCur), DS.Staging(1).MyWall, DS.GlobalXY, DS.MyInfo, StartPixelX, StartPixelX, DS.BoringIndex, DS.Staging(1).RT_Wal, DP, P3)
+                            DrawLayers_SPRITE(NewGraphics, DS.Staging(1).S(DS.StageCur), DS.Staging(1).MyWall, DS.GlobalXY, DS.MyInfo, StartPixelX, StartPixelY, DS.BoringIndex, DS.Staging(1).RT_Wal, DP, P3)
                         End If
                     End If
                 Case 4
