@@ -1,7 +1,8 @@
 Imports DEEPEX2014
 
 ''' <summary>
-''' The wall calculator's toe search and reinforced-soil integral, the design section's ground
+''' The wall calculator's toe search, net-pressure rotational safety factor with a base
+''' resisting moment and reinforced-soil integral, the design section's ground
 ''' elevation and the lattice girder read back from its section XML, each run on plain input through
 ''' the program's own routines.
 ''' </summary>
@@ -18,6 +19,29 @@ Public Class WallCalculatorAndLatticeGirderTests
         Dim wj As Double() = {0, 100, 10, 10, 10, 0}
         Dim QL(5) As Double
         Assert.Equal(3, MOD_DeepCalculator.i_MBot(1, 1, W, QL, wi, wj, 60.0, 1))
+    End Sub
+
+    <Fact>
+    Public Sub NetPressureRotationFactorCountsTheAdditionalResistingMoment()
+        ' nodes at 0 to -4, pivot at node 0, bottom at node 4; net loads +1 at nodes 0-2 (driving)
+        ' and -2 at nodes 3-4: Mdr 0.5 + 1.5 + (2.5 - 4/3) = 3.1667, Mres 8/3 + 7 = 9.6667, with a
+        ' base moment of 4 Mres is 13.6667 and FS 4.3158 (it was 9.6667 / 3.1667 = 3.0526)
+        Dim W As New MOD_WallResults.WallResults
+        W.RedimWallResults(0, 4)
+        For Z As Integer = 0 To 4
+            W.RES.EL(Z) = -Z
+            W.WI(Z, 0) = If(Z <= 2, 1.0, -2.0)
+            W.WJ(Z, 0) = W.WI(Z, 0)
+        Next
+        W.RES.iExc(0) = 1
+        Dim ST As New MOD_StageClass.Stage With {.WallBottomActive = -4}
+        Dim QL(4) As Double
+        Dim ReqToe, Mdr, Mres As Double
+        Dim FS = MOD_DeepCalculator.FS_Toe_MULTI_NETPRESSURES(0, W, ST, -1, 0, QL, 0.0, ReqToe, 0.0, 0.0, False, Mdr, Mres, 0.0, "", "", False,
+                                                            Nothing, False, New MOD_WallTemplate.WallInstance, New MODprojectInfo.ProjectInformation, 4.0)
+        Assert.Equal(9.6667 + 4, Mres, 3)
+        Assert.Equal(3.1667, Mdr, 3)
+        Assert.Equal(Mres / Mdr, FS, 9)
     End Sub
 
     <Fact>

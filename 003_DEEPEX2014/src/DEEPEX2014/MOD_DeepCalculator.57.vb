@@ -135,9 +135,9 @@ Partial Module MOD_DeepCalculator
             End If
             'Calculate the Safety factor about the bottom of the WALL
             If M_DR1 <> 0 Then
-                ' The ratio divides by Mdrive, which includes MtopDR, and uses M_RES1, so
-                ' AdditionalResistingMoment reaches the caller only through Mresist.
-                FS1 = Math.Abs(M_RES1 / Mdrive)
+                ' The ratio divides by Mdrive, which includes MtopDR, and uses Mresist, which
+                ' includes AdditionalResistingMoment, as the gross method does.
+                FS1 = Math.Abs(Mresist / Mdrive)
                 tempECHO = tempECHO + MySpaceS & "*    Moment based wall embedment safety factor FSrot.net = Mres/Mdr = " & Math.Round(FS1, 3) & CRLF
                 If OptReportXML = True Then
                     MyXML.Add_TwoParameterFraction("FS", "rot.net", "M", "res", "M", "drive", Math.Round(FS1, 3), " (rotational safety factor)")
