@@ -2,7 +2,8 @@ Imports DEEPEX2014
 
 ''' <summary>
 ''' Design section routines (a left bench, moving a two-wall section to new project coordinates,
-''' copying material changes, zero-width surcharges between two walls).
+''' copying material changes, zero-width surcharges between two walls, the basal safety summary
+''' table's rows per method).
 ''' </summary>
 Public Class DesignSectionRoutineTests
 
@@ -68,6 +69,24 @@ Public Class DesignSectionRoutineTests
         DS.ExamineSurcharges()
         Assert.Equal(4.5, DS.Surcharges(0).X1, 6)
         Assert.Equal(5.5, DS.Surcharges(0).X2, 6)
+    End Sub
+
+
+    <Fact>
+    Public Sub BasalSummaryCircularRowShowsTheCircularFactor()
+        ' both walls: Prandtl CN (equation 1) and circular (equation 2) calculated, left 1.5 and
+        ' 2.5, right 1.25 and 3.5: the circular row shows 2.5 and 3.5 (it showed 1.5 and 1.25)
+        Dim DS = TwoWalls()
+        For w = 0 To 1
+            DS.Staging(w).S(0).FS_BasalIsCalculated = True
+            DS.Staging(w).S(0).BasalFS_Methods = New List(Of MOD_StageClass.BasalFSmethod) From {
+                New MOD_StageClass.BasalFSmethod(1) With {.FSbasal = 1.5 - 0.25 * w},
+                New MOD_StageClass.BasalFSmethod(2) With {.FSbasal = 2.5 + w}}
+        Next
+        Dim S As String(,) = Nothing
+        Assert.True(DS.GenerateFSbasalSummaryTable(S))
+        Assert.Equal("FS basal Circular", S(2, 0))
+        Assert.Equal({CStr(2.5), CStr(3.5)}, {S(2, 1), S(2, 2)})
     End Sub
 
 End Class

@@ -55,7 +55,7 @@ Partial Module MOD_DesignSectionClass
             FSb = ReturnBasalFScritical(Staging(0).S, 0)
             FSb_PrandtlC = ReturnBasalFScritical(Staging(0).S, 1)
             FSb_PrandtlCAN = ReturnBasalFScritical(Staging(0).S, 3)
-            FSb_CircC = ReturnBasalFScritical(Staging(0).S, 1)
+            FSb_CircC = ReturnBasalFScritical(Staging(0).S, 2)
             ' The second-wall values start as -1 (not available), so when UseRightWall is off they
             ' never add a row.
             FSb_NonConceLeft = -1.0
@@ -67,7 +67,7 @@ Partial Module MOD_DesignSectionClass
                 FSb_NonConceLeft = ReturnBasalFScritical(Staging(1).S, 0)
                 FSb_PrandtlCLeft = ReturnBasalFScritical(Staging(1).S, 1)
                 FSb_PrandtlCANLeft = ReturnBasalFScritical(Staging(1).S, 3)
-                FSb_CircCLeft = ReturnBasalFScritical(Staging(1).S, 1)
+                FSb_CircCLeft = ReturnBasalFScritical(Staging(1).S, 2)
             End If
 
             N1 = 0
