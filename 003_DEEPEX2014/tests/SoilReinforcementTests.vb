@@ -1,8 +1,8 @@
 Imports DEEPEX2014
 
 ''' <summary>
-''' Steel soil reinforcement: a steel grid keeps its type through the text file, and corrosion
-''' shrinks a grid's design area.
+''' Steel soil reinforcement: a steel grid keeps its type through the text file, corrosion
+''' shrinks a grid's design area, and the report lists the stage's reduction factors.
 ''' </summary>
 Public Class SoilReinforcementTests
 
@@ -26,4 +26,21 @@ Public Class SoilReinforcementTests
         S.Anet = 1.5 : S.R.D = 0.5
         Assert.Equal(0.96, S.GetAreaWithLoss(0.05), 9)
     End Sub
+
+    <Fact>
+    Public Sub StageOptionFactorsReportTheCreepFactor()
+        ' a geogrid (type 9) on wall 0 in stage 0, stage options: installation 1.1, durability 1.2,
+        ' creep 3: the creep line shows 3 (it showed the installation factor 1.1)
+        Dim DS As New MOD_DesignSectionClass.DesignSection
+        DS.Staging.Clear()
+        DS.Staging.Add(New MOD_StageHolders.StageHolder)
+        DS.Staging(0).S.Add(New MOD_StageClass.Stage)
+        DS.Supports.Add(New MOD_Supports.Support With {.Type = 9, .WallIndex = 0, .IsActive = {True}})
+        Dim ST = DS.Staging(0).S(0)
+        ST.SoilReinforcementOpts.RF_I = 1.1 : ST.SoilReinforcementOpts.RF_D = 1.2 : ST.SoilReinforcementOpts.RF_C = 3
+        Dim L = DS.Generate_MSE_ReinforcementFactors(ST, 0, 0)
+        Assert.Contains("RF.i = " & CStr(1.1) & " Installation factor", L)
+        Assert.Contains("RF.c = 3 Creep reduction factor", L)
+    End Sub
+
 End Class

@@ -487,9 +487,9 @@ Partial Module MOD_DesignSectionClass
             Select Case ST.SoilReinforcementOpts.Mode
                 Case 0
                     ItemsString.Add("Soil reinforcement installation and other factors determined from stage options:")
-                    ItemsString.Add("RF.c = " & Math.Round(ST.SoilReinforcementOpts.RF_I, 3) & " Installation factor")
+                    ItemsString.Add("RF.i = " & Math.Round(ST.SoilReinforcementOpts.RF_I, 3) & " Installation factor")
                     ItemsString.Add("RF.d = " & Math.Round(ST.SoilReinforcementOpts.RF_D, 3) & " Durability reduction factor")
-                    ItemsString.Add("RF.i = " & Math.Round(ST.SoilReinforcementOpts.RF_I, 3) & " Creep reduction factor")
+                    ItemsString.Add("RF.c = " & Math.Round(ST.SoilReinforcementOpts.RF_C, 3) & " Creep reduction factor")
                     If ST.SoilReinforcementOpts.UseCapacityLoss = True Then
                         ItemsString.Add("Capacity loss defined for all reinforcements " & Math.Round(ST.SoilReinforcementOpts.CapLoss, 2) & "%")
                     End If
@@ -500,9 +500,9 @@ Partial Module MOD_DesignSectionClass
                         ' Mode 1 reads the per-stage parameters of each support at stage index
                         ' MyN, so MyN must be a valid index into SoilReinfStageParam.
                         Dim SSS As SoilReinforcementStageParameters = Supports(nn).SoilReinfStageParam(MyN)
-                        ItemsString.Add("RF.c. " & nn & " = " & Math.Round(SSS.RF_I, 3) & " Installation factor at EL " & Math.Round(Supports(nn).Z, 3))
+                        ItemsString.Add("RF.i. " & nn & " = " & Math.Round(SSS.RF_I, 3) & " Installation factor at EL " & Math.Round(Supports(nn).Z, 3))
                         ItemsString.Add("RF.d. " & nn & "= " & Math.Round(SSS.RF_D, 3) & " Durability reduction factor at EL" & Math.Round(Supports(nn).Z, 3))
-                        ItemsString.Add("RF.i. " & nn & "= " & Math.Round(SSS.RF_I, 3) & " Creep reduction factor at EL " & Math.Round(Supports(nn).Z, 3))
+                        ItemsString.Add("RF.c. " & nn & "= " & Math.Round(SSS.RF_C, 3) & " Creep reduction factor at EL " & Math.Round(Supports(nn).Z, 3))
                         If SSS.UseCapacityLoss = True Then
                             ItemsString.Add("Capacity loss defined as Loss.p." & nn & "= " & Math.Round(SSS.CapLoss, 2) & "%")
                         End If
