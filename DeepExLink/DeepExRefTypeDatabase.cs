@@ -5,13 +5,14 @@ namespace DeepExLink
 {
     /// <summary>
     /// The project's shared definitions that entities refer to by tag: wall templates and
-    /// sections, beam, hydraulic and wale sections, surfaces and nodes.
+    /// sections, beam, concrete, hydraulic and wale sections, surfaces and nodes.
     /// </summary>
     public class DeepExRefTypeDatabase
     {
         public List<WallTemplateDx> WallTemplateList { get; set; } = new List<WallTemplateDx>();
         public List<WallSectionDx> WallSectionList { get; set; } = new List<WallSectionDx>();
         public List<BeamSectionDx> BeamSectionList { get; set; } = new List<BeamSectionDx>();
+        public List<ConcreteTypeDx> ConcreteSectionList { get; set; } = new List<ConcreteTypeDx>();
         public List<HydraulicSectionDx> HydraulicSectionList { get; set; } = new List<HydraulicSectionDx>();
         public List<WaleSectionDx> WaleSectionList { get; set; } = new List<WaleSectionDx>();
         public List<SurfaceDx> SurfaceList { get; set; } = new List<SurfaceDx>();
@@ -33,6 +34,8 @@ namespace DeepExLink
         public void AddWaleSection(WaleSectionDx s) { AddOrReplace(WaleSectionList, s); }
         /// <summary>Adds the beam section, or replaces the one of the same tag.</summary>
         public void UpdateBeamSection(BeamSectionDx s) { AddOrReplace(BeamSectionList, s); }
+        /// <summary>Adds the concrete section, or replaces the one of the same tag.</summary>
+        public void UpdateConcreteSection(ConcreteTypeDx s) { AddOrReplace(ConcreteSectionList, s); }
         public void AddSurface(SurfaceDx s) { SurfaceList.Add(s); }
         public void AddNode(NodeDx n) { NodeList.Add(n); }
         /// <summary>Adds the surface section, or replaces the one of the same tag.</summary>

@@ -2,7 +2,7 @@ Imports DEEPEX2014
 
 ''' <summary>
 ''' Wall surcharges written to the FE model and the water-table line of the 2D FE plot and the sheet
-''' piles of the exports.
+''' piles and concrete wale sections of the exports.
 ''' </summary>
 Public Class FEWallLoadAndExportTests
 
@@ -80,6 +80,25 @@ Public Class FEWallLoadAndExportTests
             Assert.Equal("A", CStr(T.Shape))
         Finally
             MOD_3D_Project.Project3D = keep
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AConcreteWaleSectionIsInTheExportedProjectDatabase()
+        ' File > New's project with a concrete (slab type) wale section of H 3: the exported
+        ' project's database holds the concrete section its wale section names (it held none)
+        Dim start As New FormHandlersTests()
+        Dim P3 = MOD_3D_Project.Project3D
+        Dim W As New MOD_Wales.WaleSection With {.Type = MOD_Wales.WaleSection.WaleSectionType.Sllab, .Name = "C1"}
+        W.SL.H = 3
+        P3.WaleSections.Add(W)
+        Try
+            Dim H = New MOD_DeepLinkProjectGenerator.DeepExToHololensConverter().ExtractProject(P3)
+            Dim WS = H.GlobalProjectDB.WaleSectionList.Last()
+            Dim C = H.GlobalProjectDB.ConcreteSectionList.Single(Function(x) x.Tag = WS.ConcreteSectionTag)
+            Assert.Equal(WS.Components.GetConcretes()(0).H, C.H, 9)
+        Finally
+            P3.WaleSections.Remove(W)
         End Try
     End Sub
 End Class

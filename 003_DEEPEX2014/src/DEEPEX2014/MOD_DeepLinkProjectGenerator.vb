@@ -647,6 +647,7 @@ Module MOD_DeepLinkProjectGenerator
 
                     Dim newConcSection As DeepExLink.ConcreteTypeDx = DeepEXConcSectionToHoloConcSection(currentConcrete)
                     newConcSection.Tag = tag
+                    H.GlobalProjectDB.UpdateConcreteSection(newConcSection)
                 End If
 
             Next
