@@ -3,7 +3,8 @@ Imports DEEPEX2014
 ''' <summary>
 ''' The pile analysis calculator's steps as the pile capacity run calls them: the pile cut to a
 ''' trial penetration, the shaft resistance counted for installation torque, the steel lost to
-''' corrosion and the steel section a stress point is checked with.
+''' corrosion, the steel section a stress point is checked with, and the AASHTO tip factor of the
+''' soil at a helical pile's tip and plates.
 ''' </summary>
 Public Class PileSettlementCurveTests
 
@@ -99,6 +100,33 @@ Public Class PileSettlementCurveTests
         Dim C As New MOD_PileSettlementAnalysis.PileAnalysisCalculator
         C.PassToSteelBeam(B, H, 0, CInt(MOD_ConcreteSections.SectionType.PIPESTEEL), RES, MyI)
         Assert.Equal(14.46, B.J, 6)
+    End Sub
+
+    <Fact>
+    Public Sub AashtoTipFactorIsTakenForTheSoilAtTheTipAndThePlate()
+        ' File > New's section, a vertical helical pile of one plate 10 down from X 0, tip
+        ' resistance on and the AASHTO 9th edition factors: the tip's and the plate's design
+        ' capacities are their ultimates times the drilled pile tip factor of the soil each stands
+        ' in (the soil was never read, so the run stopped)
+        Dim start As New FormHandlersTests()
+        Dim P3 = MOD_3D_Project.Project3D
+        Dim DS = P3.DesignSections(0)
+        Dim H As New MOD_Helical.Helical_Anchor With {.Nhelix = 1}
+        Dim SP As New MOD_PILE_DEEPFND.Helical_Pile With {.isHelical = True, .Angle = 90, .X = 0, .Z = 0, .Lfix = 10}
+        SP.GeneratePlatePositions(H)
+        Dim HRES As New MOD_HelicalPileResults.HelicalPileResults
+        HRES.Redim_ResultsNstages(0, False, 0)
+        Dim HA As New MOD_HelicalPileAnalysisSettings.Helical_Analysis_Settings With {.IncludeTipResistance = True}
+        Dim Code As New MOD_SoilCodes.General_SoilCode(0) With {.HasAASHTOdefs = True}
+        MOD_SoilCodes.SetUpAASHTO_PileResistanceFactors_9TH(Code.PileR_AASHTO)
+        Dim B = DS.BoringAtX(0, 0, P3.Soils, P3.Borings, P3)
+        Dim C As New MOD_PileSettlementAnalysis.PileAnalysisCalculator
+        C.SetPlate_Strengths(0, DS.Staging(0).S(0), H, New MOD_Tiebacks.Tieback, SP, B, DS.Staging(0).Water, DS.ProjectInfo.UnitSystem,
+                             P3.Soils, Code, DS, 1, 1, 0, False, False, SP, HA, HRES, P3)
+        Dim Tip = HRES.MyTipPlate, Plate = SP.MyPlates(0)
+        Dim f = Code.PileR_AASHTO(1)
+        Assert.Equal(Tip.CAPGEOULT(0) * f.Return_TipResist(Tip.MySL(0).SoilType, 1), Tip.CAPGEO(0), 6)
+        Assert.Equal(Math.Min(Plate.CAPGEOULT(0), Plate.CAPSTR(0)) * f.Return_TipResist(Plate.MySL(0).SoilType, 1), Plate.CAPGEO(0), 6)
     End Sub
 
 End Class

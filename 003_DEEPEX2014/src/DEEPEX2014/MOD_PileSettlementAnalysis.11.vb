@@ -119,6 +119,7 @@ Partial Module MOD_PileSettlementAnalysis
                     HRES.MyTipPlate.CAPGEOULT(MyN) = CalculatePlateCapGEO_ULT(HRES.MyTipPlate, MyN, ST, GWT, MyB, MySoils, tempUserCode, DS1, UseCustomLineMode, SP, Qbearing_TENS, HRES.MyTipPlate.MyXML(MyN), "TIP", HA, HP, P3)
 
                     If tempUserCode.HasAASHTOdefs = True Then
+                        THISSOIL = HRES.MyTipPlate.MySL(MyN)
                         ' The AASHTO resistance factor is inverted into a safety factor. For
                         ' example, a factor of 0.5 gives gamma 2.
                         GammaBearing_This = 1 / tempUserCode.PileR_AASHTO(1).Return_TipResist(THISSOIL.SoilType, 1)
@@ -268,6 +269,7 @@ Partial Module MOD_PileSettlementAnalysis
                         ' GammaBearing. Otherwise the value set for the tip, or the incoming one,
                         ' carries on.
                         If tempUserCode.HasAASHTOdefs = True Then
+                            THISSOIL = SP.MyPlates(j).MySL(MyN)
                             GammaBearing_This = 1 / tempUserCode.PileR_AASHTO(1).Return_TipResist(THISSOIL.SoilType, 1)
                         End If
 

@@ -1,9 +1,11 @@
 ' Enumerations that callers of this type name and no file held; members as the callers use them.
 Namespace DEEPEX2014
 Partial Module MOD_PileSettlementAnalysis
+    ' Bearing capacity equation codes of Helical_Analysis_Settings.BearingCapEquation (BearingEq_SPT
+    ' and BearingEq_CPT); 0 Vesic and 1 Meyerhof/Hansen are the bearing equations.
     Public Enum GEO_ClayCapModels
-        SimpSPT
-        SimpleCPT
+        SimpSPT = 2
+        SimpleCPT = 3
     End Enum
     Public Enum Eh_Corr
         ICC_AC358
