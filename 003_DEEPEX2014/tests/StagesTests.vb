@@ -2,7 +2,8 @@ Imports DEEPEX2014
 
 ''' <summary>
 ''' Stages: adding, deleting and inserting a stage for the items that hold per-stage data, the
-''' staged activation of an item, copying stage methods, and the ground intersections of a line.
+''' staged activation of an item, copying stage methods, and the ground intersections of a line;
+''' and the last stage of matching soil changes.
 ''' </summary>
 Public Class StagesTests
 
@@ -50,6 +51,18 @@ Public Class StagesTests
         Assert.True(A.IsActive(2))
         Assert.True(A.IsActive(3))
         Assert.False(A.IsActive(4))
+    End Sub
+
+    <Fact>
+    Public Sub MatchingSoilChangesEachEndTheStageBeforeTheNextStarts()
+        ' Changes of one soil, variable and type starting at stages 2, 3 and 5 of 0 to 6, listed
+        ' so and as 3, 5, 2: they end at 2, 4 and 7 (the last listed later start set the end, so
+        ' a change ran to 4 over the one from 3)
+        For Each acts In {New Integer() {2, 3, 5}, New Integer() {3, 5, 2}}
+            Dim SL = acts.Select(Function(a) New MOD_PARATIE.SOIL_CHANGE With {.nACT = a}).ToList()
+            MOD_PARATIE.SOIL_CHANGE.Set_SoilChange_nFIN(SL, 6)
+            Assert.Equal({2, 4, 7}, SL.OrderBy(Function(c) c.nACT).Select(Function(c) c.nFIN).ToArray())
+        Next
     End Sub
 
     <Fact>

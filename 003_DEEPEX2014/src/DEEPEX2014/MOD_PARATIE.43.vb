@@ -126,14 +126,14 @@ Partial Module MOD_PARATIE
                                 If SL(j).TYPE = SL(k).TYPE Then
                                     ' Two changes that match on soil, variable and type but start
                                     ' at different stages split the range. The earlier one ends
-                                    ' the stage before the later begins. For example, nACT 2 and 5
-                                    ' give the first nFIN = 4. AppliedWall and nLayer are not
-                                    ' compared here.
+                                    ' the stage before the nearest later one begins. For example,
+                                    ' nACT 2, 5 and 3 give the first nFIN = 2. AppliedWall and
+                                    ' nLayer are not compared here.
                                     If SL(j).nACT <> SL(k).nACT Then
                                         If SL(j).nACT < SL(k).nACT Then
-                                            SL(j).nFIN = SL(k).nACT - 1
+                                            SL(j).nFIN = Math.Min(SL(j).nFIN, SL(k).nACT - 1)
                                         Else
-                                            SL(k).nFIN = SL(j).nACT - 1
+                                            SL(k).nFIN = Math.Min(SL(k).nFIN, SL(j).nACT - 1)
                                         End If
                                     End If
                                 End If
