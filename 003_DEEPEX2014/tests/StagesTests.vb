@@ -3,7 +3,7 @@ Imports DEEPEX2014
 ''' <summary>
 ''' Stages: adding, deleting and inserting a stage for the items that hold per-stage data, the
 ''' staged activation of an item, copying stage methods, and the ground intersections of a line;
-''' and the last stage of matching soil changes.
+''' the last stage of matching soil changes, and of a soil change ending before an inserted stage.
 ''' </summary>
 Public Class StagesTests
 
@@ -63,6 +63,27 @@ Public Class StagesTests
             MOD_PARATIE.SOIL_CHANGE.Set_SoilChange_nFIN(SL, 6)
             Assert.Equal({2, 4, 7}, SL.OrderBy(Function(c) c.nACT).Select(Function(c) c.nFIN).ToArray())
         Next
+    End Sub
+
+    <Fact>
+    Public Sub StageInsertedAfterASoilChangesLastStageLeavesItsEnd()
+        ' File > New's section with stages 0 to 3, a soil change of stages 0 to 1 and one of 2 to
+        ' 3: a stage inserted at 2 leaves the first ending at 1 (it ran to 2) and moves the second
+        ' to 3 to 4
+        Dim start As New FormHandlersTests()
+        Dim P3 = MOD_3D_Project.Project3D
+        Dim DS = P3.DesignSections(0)
+        For i As Integer = 1 To 3
+            DeepCommandCenter.AddStageDS(DS, P3)
+        Next
+        DS.Soil_Changes.Clear()
+        DS.Soil_Changes.Add(New MOD_PARATIE.SOIL_CHANGE With {.nACT = 0, .nFIN = 1})
+        DS.Soil_Changes.Add(New MOD_PARATIE.SOIL_CHANGE With {.nACT = 2, .nFIN = 3, .VAR = 1})
+        Dim closer = FormHandlersTests.CloseMessageBoxes()
+        MOD_Stages.InsertStage(2, DS, P3)
+        closer.Dispose()
+        Assert.Equal(1, DS.Soil_Changes(0).nFIN)
+        Assert.Equal({3, 4}, {DS.Soil_Changes(1).nACT, DS.Soil_Changes(1).nFIN})
     End Sub
 
     <Fact>

@@ -159,10 +159,10 @@ line1120:
                 End Try
                 Try
                     For j = 0 To .Soil_Changes.Count - 1
-                        ' Activation moves only when it is at or after the insert point; the final
-                        ' stage index always moves.
+                        ' Activation and the final stage index move only when they are at or
+                        ' after the insert point.
                         If .Soil_Changes(j).nACT >= MyN Then .Soil_Changes(j).nACT += 1
-                        .Soil_Changes(j).nFIN += 1
+                        If .Soil_Changes(j).nFIN >= MyN Then .Soil_Changes(j).nFIN += 1
                     Next
                 Catch ex As Exception
 
