@@ -2,8 +2,8 @@ Imports DEEPEX2014
 
 ''' <summary>
 ''' Slope stability pieces that a run goes through: the slip points around a wall, the loads and
-''' moments put on the slices, the surface extrapolation of the searches, and the soil nails and
-''' facings whose input and envelopes a run keeps.
+''' moments put on the slices, the surface extrapolation of the searches, the soil nails and
+''' facings whose input and envelopes a run keeps, and the support width of a 3D search.
 ''' </summary>
 Public Class SlopeSearchTests
 
@@ -134,6 +134,20 @@ Public Class SlopeSearchTests
         F.CustomEL = {0.0, 1.0, 2.0, 3.0}
         F.InsertStage(1)
         Assert.Equal({0.0, 1.0, 1.0, 2.0, 3.0}, F.CustomEL)
+    End Sub
+
+    <Fact>
+    Public Sub SupportWidthOfA3DSearchIsReadAtTheAnalysedStage()
+        ' Width from the supports (type 2), a wall at Y 10 and a support spaced 100, wider than
+        ' the wall's spacing, active in stage 1 only: at stage 1 the width is -40 to 60 (stage 0's
+        ' flag was read, which gave the wall's spacing)
+        Dim W As New MOD_WallTemplate.WallInstance With {.Y = 10}
+        Dim SP As New MOD_Supports.Support With {.S = 100, .IsActive = {False, True}}
+        Dim SL As New MOD_SlopeStabl.SlopeSearch With {.L3D_Type = 2}
+        Dim y1 As Double = 100, y2 As Double = -100
+        MOD_SlopeStabl.Find_Ylimits_UniformAreaSurcharges(1, W, New List(Of MOD_Supports.Support) From {SP}, Nothing, y1, y2, SL)
+        Assert.Equal(-40.0, y1, 9)
+        Assert.Equal(60.0, y2, 9)
     End Sub
 
 End Class

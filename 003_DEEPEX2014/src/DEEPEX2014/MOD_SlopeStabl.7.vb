@@ -59,6 +59,7 @@ Public Sub Find_Ylimits_UniformAreaSurcharges(ByRef MyN1 As Integer, ByRef MyW A
             mys2 = SP.Count - 1
             ' An empty support list goes to the catch, which uses the wall spacing.
             If mys2 < 0 Then Throw New System.Exception
+            kk = MyN1
             For j = 0 To mys2
                 If SP(j).IsActive(kk) = True Then
                     hs = Max(hs, SP(j).S)
