@@ -785,13 +785,13 @@ l0:
                 Case 0
                     If DrawHelicalPileResults.ShowGlobalsAxes = True Then
                         For ii = 0 To Nmax
-                            MyTop(ii) = W.PYpileRES(ii).VTOP_XX
-                            myBot(ii) = W.PYpileRES(ii).VBOT_XX
+                            MyTop(ii) = W.PYpileRES(ii).VTOP_XX_global
+                            myBot(ii) = W.PYpileRES(ii).VBOT_XX_global
                         Next
                     Else
                         For ii = 0 To Nmax
-                            MyTop(ii) = W.PYpileRES(ii).VTOP_XX_global
-                            myBot(ii) = W.PYpileRES(ii).VBOT_XX_global
+                            MyTop(ii) = W.PYpileRES(ii).VTOP_XX
+                            myBot(ii) = W.PYpileRES(ii).VBOT_XX
                         Next
                     End If
 
