@@ -1120,11 +1120,15 @@ Public Module MOD_ModelOptimizer
                                                   OptDSThreader(MyIndex).iSUP, OptDSThreader(MyIndex).valSupStages,
                                                   OptDSThreader(MyIndex).DexcBelow, Project3D, FileNo)
                 ' Both counters advance for every combination, kept or rejected.
-                GlobalPBARvalue += 1
-                DSmultiThreader.CurrentTotal += 1
+                System.Threading.Interlocked.Increment(GlobalPBARvalue)
+                System.Threading.Interlocked.Increment(DSmultiThreader.CurrentTotal)
                 ' Results are appended to the module-level resultMulti in completion order. The
                 ' caller sorts them by Mmax afterwards.
-                If res IsNot Nothing Then resultMulti.Add(res)
+                If res IsNot Nothing Then
+                    SyncLock resultMulti
+                        resultMulti.Add(res)
+                    End SyncLock
+                End If
                 OptDSThreader(MyIndex).My_scratchClosefile()
             Next
         End Sub
