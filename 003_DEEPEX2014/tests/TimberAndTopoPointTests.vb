@@ -8,8 +8,8 @@ Imports DEEPEX2014.MOD_TopoPointReportGen
 ''' AASHTO timber checks of rectangular members (lateral buckling moment, tension with biaxial
 ''' bending, the moment resistances kept for an overstressed section, and the optimizer's use of
 ''' the member's effective lengths), and topographic monitoring: the direction of a point connector
-''' read back under another culture, the date range over several measurement sets and the symbols
-''' given to sets styled at random.
+''' read back under another culture, the date range over several measurement sets, the symbols
+''' given to sets styled at random, and the movement plan passing over a set not yet read by its date.
 ''' </summary>
 Public Class TimberAndTopoPointTests
 
@@ -116,6 +116,16 @@ Public Class TimberAndTopoPointTests
         TopoPointReportGenerator.GetMinMaxDates(L, d1, d2)
         Assert.Equal(New Date(2020, 1, 2, 8, 0, 0), d1)
         Assert.Equal(New Date(2020, 1, 20, 9, 30, 0), d2)
+    End Sub
+
+    <Fact>
+    Public Sub MovementPlanSkipsASetWithNoReadingBeforeTheDate()
+        ' the only reading is of 5 Jan 2020, so on 1 Jan 2020 the set adds no point
+        Dim site As New MOD_InclinoViewer.Saite With {.GeneralInfo = New MODprojectInfo.ProjectInformation With {.UnitSystem = 2}}
+        Dim grp As New DeepEx2.Monitoring.TopoMonitoring
+        grp.Measurements.Add(TopoSet("01/05/2020 14:00:00"))
+        site.TopoMonitoringGroups.Add(grp)
+        Assert.Empty(MOD_MovementPlan.MoveDataPoint.GenerateListFromSiteTopoMaxVals(site, New Date(2020, 1, 1), 4))
     End Sub
 
     <Fact>

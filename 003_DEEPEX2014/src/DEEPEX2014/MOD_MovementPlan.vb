@@ -900,7 +900,7 @@ Public Module MOD_MovementPlan
                     UID += 1
                     If LL.ExcludeFromReport = False Then
                         Dim lastMeasure = LL.GetLastMeasurementBeforeTime(DT)
-                        If LL IsNot Nothing Then
+                        If lastMeasure IsNot Nothing Then
                             Select Case VAL_TYP
                                 Case 4, 7
                                     Dim ao As New MoveDataPoint
