@@ -3,7 +3,7 @@ Imports DEEPEX2014
 ''' <summary>
 ''' The effective area of a helical plate, the share of a footing's load on a slice whose base rises
 ''' to the right, a blank line in an ABIM import file, the stress check of a strut with a
-''' capacity profile and the torque rating capacity of a helical anchor.
+''' capacity profile, the torque rating capacity of a helical anchor and its tieback read back.
 ''' </summary>
 Public Class HelicalPlateAndStrutCapacityTests
 
@@ -62,6 +62,28 @@ Public Class HelicalPlateAndStrutCapacityTests
         Dim Pult = H.Helical_GEOCAP(0, Nothing, Nothing, H, Nothing, H.MyTB, Nothing, Nothing, Nothing, 1, Nothing, Nothing, DS, 2.0, 2.0, QDES, False, False, Nothing, Nothing)
         Assert.Equal(30.0, Pult, 9)
         Assert.Equal(15.0, QDES, 9)
+    End Sub
+
+    <Fact>
+    Public Sub HelicalAnchorTiebackIsReadBackAsSavedAndFromEarlierFiles()
+        ' Fmax 123 is saved in HelicalSection; earlier files held it inside HelicalPileConfigurations
+        ' (there it was skipped, and Fmax came back 0)
+        If MOD_Concrete.Rebars Is Nothing Then ReDim MOD_Concrete.Rebars(0)
+        Dim MyI As New MODprojectInfo.ProjectInformation With {.UnitSystem = 2, .RoundF = 3}
+        Dim H As New MOD_Helical.Helical_Anchor
+        H.MyTB.Fmax = 123
+        Dim sb As New System.Text.StringBuilder
+        Using w = System.Xml.XmlWriter.Create(sb)
+            H.WriteToXML(w, "0", MyI)
+        End Using
+        Dim doc As New System.Xml.XmlDocument
+        doc.LoadXml(sb.ToString)
+        For Each earlier As Boolean In {False, True}
+            If earlier Then doc.DocumentElement("HelicalPileConfigurations").AppendChild(doc.DocumentElement("TiebackSection"))
+            Dim r As New MOD_Helical.Helical_Anchor
+            r.ReadFromXML(doc.DocumentElement, 2, MyI)
+            Assert.Equal(123.0, r.MyTB.Fmax)
+        Next
     End Sub
 
 End Class

@@ -244,6 +244,9 @@ Partial Module MOD_Helical
                         Dim newConfig As New HelicalPlateConfiguration(tempU)
                         newConfig.ReadFromXML(xi, tempU)
                         HelicalPlateConfigs.Add(newConfig)
+                    Case "TiebackSection"
+                        ' Earlier files hold the tieback here, inside the configurations.
+                        ReadTiebackXML(xi.ChildNodes, MyTB)
                 End Select
             Next
         End Sub
