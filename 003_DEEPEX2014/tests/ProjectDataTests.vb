@@ -23,10 +23,26 @@ Public Class SpokenNumberTests
 End Class
 
 ''' <summary>
-''' Crews of the project schedule: crew lists loaded from the crew files and the crew density
-''' factor that slows production when crews crowd the work area.
+''' Crews of the project schedule: crew lists loaded from the crew files, the crew density
+''' factor that slows production when crews crowd the work area, and a subcrew's crew counts read
+''' back from a project file.
 ''' </summary>
 Public Class ProjectCrewTests
+
+    <Fact>
+    Public Sub SubcrewCrewCountsAreReadBackFromTheFile()
+        ' counts 2 and 3 saved with the subcrew (the subcrew's own node was read for them, so none came back)
+        Dim c As New MOD_ProjectManagement.SubCrew With {.Ncrews = {2, 3}}
+        Dim sb As New System.Text.StringBuilder
+        Using w = System.Xml.XmlWriter.Create(sb)
+            MOD_ProjectManagement.WriteSubCrewToXML(w, c, "SubCrew", "0")
+        End Using
+        Dim doc As New System.Xml.XmlDocument
+        doc.LoadXml(sb.ToString)
+        Dim r As New MOD_ProjectManagement.SubCrew
+        MOD_ProjectManagement.ReadSubCrewXML(doc.DocumentElement, r)
+        Assert.Equal({2, 3}, r.Ncrews)
+    End Sub
 
     <Fact>
     Public Sub ExcavationCrewFileLoadsEveryCrewLine()
