@@ -1043,6 +1043,9 @@ Public Module MOD_ModelOptimizer
             For iThread = 0 To NThreads - 1
                 Dim ThreadCombs As New List(Of ListOfListOfDouble)
                 Dim DoNotWriteScratch As Boolean = True
+                ' With fewer combinations than threads, each of the first threads takes one.
+                valComb2 = ThreadCombs
+                If NPerThread = 0 And Remainder > 0 Then ThreadCombs.Add(valCombs(iThread)) : Remainder -= 1
                 For k = 0 To NPerThread - 1
                     ThreadCombs.Add(New ListOfListOfDouble)
                     ThreadCombs(k) = valCombs(k + iThread * NPerThread + Shift)
@@ -1119,9 +1122,6 @@ Public Module MOD_ModelOptimizer
                                                   OptDSThreader(MyIndex).My_Scratch, OptDSThreader(MyIndex).valCombs(f),
                                                   OptDSThreader(MyIndex).iSUP, OptDSThreader(MyIndex).valSupStages,
                                                   OptDSThreader(MyIndex).DexcBelow, Project3D, FileNo)
-                ' Both counters advance for every combination, kept or rejected.
-                System.Threading.Interlocked.Increment(GlobalPBARvalue)
-                System.Threading.Interlocked.Increment(DSmultiThreader.CurrentTotal)
                 ' Results are appended to the module-level resultMulti in completion order. The
                 ' caller sorts them by Mmax afterwards.
                 If res IsNot Nothing Then
@@ -1130,6 +1130,10 @@ Public Module MOD_ModelOptimizer
                     End SyncLock
                 End If
                 OptDSThreader(MyIndex).My_scratchClosefile()
+                ' Both counters advance for every combination, kept or rejected, once its result
+                ' is in, as the wait ends and the threads are aborted when the count is full.
+                System.Threading.Interlocked.Increment(GlobalPBARvalue)
+                System.Threading.Interlocked.Increment(DSmultiThreader.CurrentTotal)
             Next
         End Sub
 
