@@ -242,6 +242,7 @@ Partial Module MOD_RCsolver_Calculations
 
                     Case MOD_ConcreteCode.ConcreteCode.GENERALTYPE_AS3600_2018
 
+                        As_max = 0.08 * MyCE.Sections(Section_index).A
                         As_temp_min = AS3600_2018_Return_As_min(MyCE.Sections(Section_index), TempS, MyI, MyXML, Code_Unlimited)
 
                         If As_temp_min > As_calc Then
@@ -314,6 +315,7 @@ Partial Module MOD_RCsolver_Calculations
                         As_calc = Return_As_calc(MyCE.Sections(Section_index), TempS, MyI, MyCode, Calc_resulted, MyXML, MyCE.Load_Min(Section_index).Mxx, Code_Unlimited, False)
 
                         Calc_resulted = True
+                        As_max = 0.08 * MyCE.Sections(Section_index).A
 
                         As_req = Math.Min(As_calc, As_max)
                         As_req = Math.Max(As_req, As_temp_min)

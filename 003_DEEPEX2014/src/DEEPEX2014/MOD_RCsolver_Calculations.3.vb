@@ -76,6 +76,7 @@ Partial Module MOD_RCsolver_Calculations
 
                     Case 3
 
+                        As_max = 0.08 * MyCE.Sections(Section_index).A
                         As_min = AS3600_2018_Return_As_min(MyCE.Sections(Section_index), TempS, MyI, MyXML, IsTopOut)
                         If As_min > As_calc Then As_calc = As_min
                         If As_calc > As_max Then
@@ -164,6 +165,7 @@ Partial Module MOD_RCsolver_Calculations
                                                         MyI, MyCode, Calc_resulted, MyXML, MyCE.Load_Min(Section_index).Mxx, IsTopOut, False)
 
                         If Calc_resulted = False Then Exit Sub
+                        As_max = 0.08 * MyCE.Sections(Section_index).A
 
                         If As_calc > As_max Then
                             Calc_resulted = False
