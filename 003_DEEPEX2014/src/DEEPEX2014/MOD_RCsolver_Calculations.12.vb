@@ -259,7 +259,7 @@ Partial Module MOD_RCsolver_Calculations
             Dim Kt As Double = Return_kt(MyI, MyCode)
             ' This is read before the loop with i still 0.
             Dim fcd As Double = Return_Fcd(MyCols(i).Sections(0), MyCode.gConc, MyCode.acc, Kt)
-            Dim Fctm_beam As Double = Return_Fcm(MyBeam.Sections(0), MyI)
+            Dim Fctm_beam As Double = Return_Fctm(MyBeam.Sections(0), MyI)
             Dim Fyd As Double = Return_Fyd(MyCode, MyBeam.Sections(0), MyCode.gConc, MyI)
             Dim Kd_L, K2_L, Kd_R, K2_R As Double
 
@@ -333,7 +333,7 @@ Partial Module MOD_RCsolver_Calculations
             Dim b_column, h_column As Double
             Dim Kt As Double = Return_kt(MyI, MyCode)
             Dim fcd As Double = Return_Fcd(MyCols(i).Sections(0), MyCode.gConc, MyCode.acc, Kt)
-            Dim Fctm_beam As Double = Return_Fcm(MyBeam.Sections(0), MyI)
+            Dim Fctm_beam As Double = Return_Fctm(MyBeam.Sections(0), MyI)
             Dim Fyd As Double = Return_Fyd(MyCode, MyBeam.Sections(0), MyCode.gConc, MyI)
             Dim Kd_L, K2_L, Kd_R, K2_R As Double
 
