@@ -2,8 +2,8 @@ Imports DEEPEX2014
 
 ''' <summary>
 ''' Calculator and soil code steps: the Peck stiff clay 50% limit, Hoek-Brown strength in
-''' tension, the ASCE 7 0.6D + 0.7E case, the HK 2021 pipe shear area, segmental joint
-''' profiles and the soil nail save.
+''' tension, the ASCE 7 0.6D + 0.7E case, the crane live load factor of the deep foundation
+''' factor table, the HK 2021 pipe shear area, segmental joint profiles and the soil nail save.
 ''' </summary>
 Public Class CalculatorAndSoilCodeTests
 
@@ -39,6 +39,21 @@ Public Class CalculatorAndSoilCodeTests
         MOD_SoilCodes.SetASCE7_SpecificCaseFactors(s, 60, False)
         Assert.Equal(0.7, s.FS_EQ.ValMax, 9)
         Assert.Equal(0.7, s.F_EQ, 9)
+    End Sub
+
+    <Fact>
+    Public Sub DeepFoundationFactorTableShowsTheCraneLiveLoadFactor()
+        ' all factors shown; type 38 (crane live load) takes FS_CRANE_LL 1.6 / 0, not the 1.2 / 0
+        ' of FS_CRANE_DL that the crane dead load row (39) shows
+        MOD_LoadTypes.LoadType.ResetLoadTypeDescriptions(MOD_LoadTypes.LoadType.LoadType_Describe)
+        Dim SC As New MOD_SoilCodes.SoilCodeCase With {.RiskBasedMethodForPileCapacity = 1}
+        SC.FS_CRANE_LL.SetValues(1.6, 0.0)
+        SC.FS_CRANE_DL.SetValues(1.2, 0.0)
+        Dim s(,) As String = Nothing
+        MOD_SoilCodes.GenerateSoilCodeCaseTableVerticalAASHTO_DeepFND(s, SC, False, "", True, New MOD_LoadGroup.LoadGroup, 0, Nothing, 0, 0, False)
+        Dim name As String = MOD_LoadTypes.LoadType.LoadType_Describe(MOD_SoilCodes.ASCE7_22_5A)
+        Dim row As Integer = Enumerable.Range(0, s.GetLength(1)).First(Function(r) s(0, r) = name)
+        Assert.Equal("1.6" & vbTab & "0", s(1, row))
     End Sub
 
     <Fact>

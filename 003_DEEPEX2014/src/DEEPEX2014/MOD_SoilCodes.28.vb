@@ -255,7 +255,7 @@ Partial Module MOD_SoilCodes
         If ChecklistLoad(ASCE7_22_5A) Then
             IR += 1
             s(0, IR) = LoadType.LoadType_Describe(ASCE7_22_5A)
-            s(1, IR) = AASHTO_LoadFactor.ReturnAASHTOfactorString(SC.FS_CRANE_DL)
+            s(1, IR) = AASHTO_LoadFactor.ReturnAASHTOfactorString(SC.FS_CRANE_LL)
         End If
 
 
