@@ -567,6 +567,7 @@ Partial Module MOD_RCsolver_Calculations
                             As_Min = Max(As_Min, AdditionalAmin)
 
                         End If
+                        As_max = 0.08 * MySEC.A
                         If As_Min > Asreq Then Asreq = As_Min
                     End If
 
