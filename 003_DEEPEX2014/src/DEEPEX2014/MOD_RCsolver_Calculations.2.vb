@@ -313,7 +313,7 @@ Partial Module MOD_RCsolver_Calculations
                         As_temp_min = AS3600_2018_Return_As_min(MyCE.Sections(Section_index), TempS, MyI, MyXML, Code_Unlimited)
 
                         As_calc = Return_As_calc(MyCE.Sections(Section_index), TempS, MyI, MyCode, Calc_resulted, MyXML, MyCE.Load_Min(Section_index).Mxx, Code_Unlimited, False)
-
+                        If Calc_resulted = False Then Exit Sub
                         Calc_resulted = True
                         As_max = 0.08 * MyCE.Sections(Section_index).A
 
