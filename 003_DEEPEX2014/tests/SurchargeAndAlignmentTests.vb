@@ -74,6 +74,29 @@ Public Class SurchargeAndAlignmentTests
     End Sub
 
     <Fact>
+    Public Sub ALineBetweenTwoNodesRunsFromThePointNearestTheStartOfItsOwnAlignment()
+        ' stations at x = 0, 1000, 2000 and 3000 on one road along y = 0; the point nearest the start
+        ' was looked for on every alignment and its index used on the end's alignment: the line
+        ' from -10 to 2500 began at 1000, the one from 1040 to 2040 read past the end's alignment
+        Dim P3 As New MOD_3D_Project.Project3D_Deep
+        P3.CadMapperRoads.Roads.Add(MajorRoad(Enumerable.Range(0, 19).SelectMany(Function(k) {-500.0 + 250 * k, 0.0}).ToArray))
+        For Each x In {0.0, 1000.0, 2000.0, 3000.0}
+            Dim C As New MOD_SubwayAlignmentOptimization.StationPositionCandidate
+            C.ST.Add(New StationTemplate With {.PointOfRef = New Node3D(x, 0, 0), .width = 20, .Length = 100})
+            C.PT_IN.Add(New Node3D(x - 50, 0, 0)) : C.PT_OUT.Add(New Node3D(x + 50, 0, 0))
+            C.RoadRef.Add(New List(Of Integer) From {0})
+            P3.SubwayOptimizer.StationOptions.Add(C)
+        Next
+        For Each se In {({-10.0, 2500.0}), ({1040.0, 2040.0})}
+            SubwayOptionNodes.GenerateNodesForSubwayOptimizationOld(P3, New Node3D(se(0), 0, 0), New Node3D(se(1), 0, 0))
+            Dim X = P3.SubwayLines.Last.Points.Select(Function(p) p.Point.X).ToList
+            If X(0) <> se(0) Then X.Reverse()
+            Assert.Equal({se(0), se(1)}, {X(0), X.Last})
+            Assert.True(Math.Abs(X(1) - se(0)) <= 10, String.Join(" ", X))
+        Next
+    End Sub
+
+    <Fact>
     Public Sub SuProfileTagsAreReadBack()
         Dim counter As Integer = MOD_SuProfile.SuProfile.CounterNextTag
         Try

@@ -37,11 +37,14 @@ Partial Module MOD_SubwayAlignment
 
                 LineAlignments = GenerateAllAlignmentsFromCandidate(p3, p3.SubwayOptimizer.StationOptions, LineStartID, isOriginalarrayUsed)
                 isOriginalarrayUsed = False
-                ' This reset makes the start search below run again over the generated points.
-                ' LineEndDistance is still -1 at this point.
-                LineStartDistance = -1
+                ' LineStartID held the station option index; below it becomes the index of the
+                ' point nearest nodeStart on the alignment chosen for the end, or stays -1 when no
+                ' alignment was generated. LineEndDistance is still -1 at this point.
+                LineStartID = -1
                 For i = 0 To LineAlignments.Count - 1
                     Dim Points As List(Of AlignmentNode) = LineAlignments(i).Points
+                    Dim AlignmentStartID As Integer = -1
+                    LineStartDistance = -1
                     For j = 0 To Points.Count - 1
                         Dim ST As Node3D = Points(j).Point
                         Dim Distance As Double = Math.Sqrt((nodeEnd.X - ST.X) ^ 2 + (nodeEnd.Y - ST.Y) ^ 2)
@@ -51,17 +54,18 @@ Partial Module MOD_SubwayAlignment
                             LineEndID = j
 
                         End If
-                        ' The point nearest nodeStart is searched over every alignment and only
-                        ' its index j is kept. That index is then used on the alignment chosen for
-                        ' the end.
+                        ' The point nearest nodeStart is searched on each alignment; only the one
+                        ' on the alignment chosen for the end is kept, as the points are taken
+                        ' from that alignment.
                         Distance = Math.Sqrt((nodeStart.X - ST.X) ^ 2 + (nodeStart.Y - ST.Y) ^ 2)
                         If LineStartDistance = -1 Or Distance < LineStartDistance Then
-                            LineStartID = j
+                            AlignmentStartID = j
                             LineStartDistance = Distance
                         End If
 
 
                     Next
+                    If LineEndofSubAlignmentID = i Then LineStartID = AlignmentStartID
                 Next
                 ' Points are copied in ascending index order, so the output starts at whichever of
                 ' nodeStart and nodeEnd belongs to the lower index. Clones of both given nodes are
