@@ -10,7 +10,7 @@ Imports DEEPEX2014.MOD_WallTypeClass
 ''' critical shear capacity. Wall type catalogue: a soil mix entry mapped back. Wall elements: the
 ''' shear reinforcement row of the results table. Wall perimeters: segments read back, the
 ''' closing segment of a range, the names of reset wall items and the stages of a segment that
-''' gets a wall element.
+''' gets a wall element, and a copied perimeter's own segments.
 ''' </summary>
 Public Class WallPerimeterAndResultTests
 
@@ -162,6 +162,20 @@ Public Class WallPerimeterAndResultTests
         R.StringToWallSegment(e, n, D, V, P3)
         R.StringToWallSegment(e, n, D, V, P3)
         Assert.Equal("B", R.Name)
+    End Sub
+
+    <Fact>
+    Public Sub ACopiedPerimeterHasSegmentsOfItsOwn()
+        ' the Wall Perimeters dialog edits copies so that Cancel keeps the project's perimeters; the
+        ' copies held the same segments, so an edit in the dialog changed the project's too
+        Dim P3 As New MOD_3D_Project.Project3D_Deep
+        Dim WP As New MOD_WallPerimeters.WallPerimeter(False, P3)
+        WP.SEGS.Add(New MOD_WallPerimeters.WallSegment("T") With {.L1 = 1, .WallSectionIndex = 2})
+        Dim WP2 As MOD_WallPerimeters.WallPerimeter = Nothing
+        WP.CopyTo(WP2, True, 0, P3)
+        WP2.SEGS(0).L1 = 5
+        Assert.Equal(1.0, WP.SEGS(0).L1)
+        Assert.Equal({"T", "2"}, {WP2.SEGS(0).Tag, CStr(WP2.SEGS(0).WallSectionIndex)})
     End Sub
 
     <Fact>

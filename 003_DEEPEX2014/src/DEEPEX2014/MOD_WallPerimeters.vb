@@ -687,7 +687,15 @@ Partial Public Module MOD_WallPerimeters
 
                 WP2.SEGS.Clear()
 
-                WP2.SEGS.AddRange(Me.SEGS)
+                ' Each segment is copied, so editing WP2 leaves this perimeter as it is. Copy keeps
+                ' the tags and leaves out the four fields set after it.
+                For Each S As WallSegment In Me.SEGS
+                    Dim S2 As WallSegment = Nothing
+                    S.Copy(S2, True, "", P3, True)
+                    S2.UseIndividualElements = S.UseIndividualElements : S2.WallSectionIndex = S.WallSectionIndex
+                    S2.StageManager = S.StageManager.Clone() : S2.Items = DeepExLink.Utilities.XML.CloneThroughSerialization(S.Items)
+                    WP2.SEGS.Add(S2)
+                Next
 
                 ' If this IsActive is Nothing, the exception is swallowed and WP2 keeps its
                 ' previous activation array.
