@@ -90,4 +90,16 @@ Public Class ConventionalPressureAndKpTests
         Assert.Equal(20.0, QL(2), 9)
         Assert.Equal(0.0, QL(3), 9)
     End Sub
+
+    <Fact>
+    Public Sub WmataInfluenceLimitOnTheRightIsTakenOnTheRightGround()
+        ' flat ground 10 on the right (driving side), cut to 0 on the left: the 1:1 line from the
+        ' wall foot meets the right ground at X = 10 (it met the left ground at the wall, X = 0)
+        Dim ST As New MOD_StageClass.Stage
+        ST.SurfaceL = {New ModMain.Dpoint With {.X = -20, .Y = 0}, New ModMain.Dpoint With {.X = 0, .Y = 0}}
+        ST.SurfaceR = {New ModMain.Dpoint With {.X = 0, .Y = 10}, New ModMain.Dpoint With {.X = 20, .Y = 10}}
+        Dim MaxH, XLim As Double
+        MOD_WMATA.WMATA_METHODS.FindMaxElevationWithinInfluenceLine(0, ST, Nothing, 1, New MODprojectInfo.ProjectInformation With {.UnitSystem = 1}, MaxH, XLim, Nothing)
+        Assert.Equal(10.0, XLim, 6)
+    End Sub
 End Class

@@ -229,7 +229,7 @@ Module MOD_WMATA
                     XL = ST.SurfaceR(0).X + XGR
                     VECT.X = ST.SurfaceR(0).X
                     dblTemp = Math.PI / 4
-                    PNTS = Mod_Math.VectorSurfaceLineIntersect(VECT, dblTemp, ST.SurfaceL, False)
+                    PNTS = Mod_Math.VectorSurfaceLineIntersect(VECT, dblTemp, ST.SurfaceR, False)
                     If PNTS.Count > 0 Then XL = PNTS(0).X
                 End If
                 xLIM1 = XL
@@ -259,7 +259,7 @@ Module MOD_WMATA
                 XL = ST.SurfaceR(0).X + XGR
                 VECT.X = ST.SurfaceR(0).X
                 dblTemp = Math.PI / 4
-                PNTS = Mod_Math.VectorSurfaceLineIntersect(VECT, dblTemp, ST.SurfaceL, False)
+                PNTS = Mod_Math.VectorSurfaceLineIntersect(VECT, dblTemp, ST.SurfaceR, False)
                 If PNTS.Count > 0 Then XL = PNTS(0).X
                 ELgr_max = Y_Surface(MyN, XL, ST, MyW, P3, False)
                 For i = 0 To iSrf1
