@@ -28,6 +28,15 @@ Public Class SoilsAndWaterTests
     End Sub
 
     <Fact>
+    Public Sub RockOfAGroupKeepsTheGroupsStrengthModelByDefault()
+        ' limestone takes Hoek-Brown and marble Eberhardt 2015 from their groups (both were set to
+        ' 0, no model, by the default argument)
+        Dim MyI As New MODprojectInfo.ProjectInformation With {.UnitSystem = 1}
+        Assert.Equal(1, CInt(MODsoils.Soil.EstimateRockParameters(0, 2, MyI).RockStrengthModel))
+        Assert.Equal(3, CInt(MODsoils.Soil.EstimateRockParameters(1, 2, MyI).RockStrengthModel))
+    End Sub
+
+    <Fact>
     Public Sub SoilsReadFromAGeoFileAreNotDoubled()
         ' the saved count node (last index 1) comes before the two soil nodes
         Dim X As New Xml.XmlDocument

@@ -211,7 +211,7 @@ Partial Module MODsoils
         ''' All constants here are in unit system 1. The result is converted at the end when the
         ''' project uses another system.
         ''' </summary>
-        Public Shared Function EstimateRockParameters(ByVal rockType As Integer, ByVal strength As Integer, ByRef MyI As ProjectInformation, Optional PreferredRockStrengthModel As Integer = 0) As Soil
+        Public Shared Function EstimateRockParameters(ByVal rockType As Integer, ByVal strength As Integer, ByRef MyI As ProjectInformation, Optional PreferredRockStrengthModel As Integer = -1) As Soil
             Dim rock As New Soil(False)
             rock.RockExactType = rockType
             rock.Description = GetRockTypeName(rockType)
@@ -276,8 +276,8 @@ Partial Module MODsoils
                     rock.v = 0.25
                     rock = AssignStrengthParameters(rock, strength, 1000, 3000, 0.000001, 30, 40, 15 * UCSTOBondRatio, 0.7)
             End Select
-            ' The default argument 0 passes this test, so the group's model is kept only when a
-            ' negative value is passed.
+            ' The default argument -1 keeps the group's model. Any value of 0 or more, as the command's
+            ' 0 (no rock strength model), replaces it.
             If PreferredRockStrengthModel >= 0 Then rock.RockStrengthModel = PreferredRockStrengthModel
             ' Rounding happens before Ko, Ka and Kp are derived, so those use the rounded FR.
             ' Math.Round rounds halves to even.
