@@ -38,6 +38,18 @@ Public Class BoringsAndMeshTests
     End Sub
 
     <Fact>
+    Public Sub CrossingThroughAVertexKeepsTheSegmentIndicesInStep()
+        ' line (0,5) .. (30,5); the ground crosses it at vertex 1 (X 10, found on segments 0 and
+        ' 1) and on segment 2 (X 25): two crossings on segments 1 and 2 (Iint kept 0, 1, 2)
+        Dim SL As New ModBorings.SurfaceLine
+        SL.GenerateFromDpoints({P(0, 5), P(10, 5), P(20, 5), P(30, 5)})
+        Dim Iint As New List(Of Integer)
+        Dim PTint = SL.InternalPointsIntersect({5.0, 15, 20, 30}, {0.0, 10, 10, 0}, Iint)
+        Assert.Equal({10.0, 25.0}, PTint.Select(Function(q) q.X).ToArray())
+        Assert.Equal({1, 2}, Iint.ToArray())
+    End Sub
+
+    <Fact>
     Public Sub RenumberingSoilsRecomputesKoOfTheDeepestLayer()
         ' Two layers; the deepest is soil 2 (KoNC 0.4, nOCR 0.5) with OCR 4: Ko = 0.4 x 4^0.5 = 0.8.
         Dim keepB As Integer = ModBorings.Nborings, keepS As Integer = MODsoils.Nsoils

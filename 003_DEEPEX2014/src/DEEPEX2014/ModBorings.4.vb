@@ -120,7 +120,11 @@ Partial Module ModBorings
             Next i
 
             If PTint.Count > 0 Then
-                ListRemoveDuplicates(PTint)
+                ' A crossing found twice (through a shared vertex) keeps its later entry, on the
+                ' segment that starts there, and Iint drops the same entry as PTint.
+                For i = PTint.Count - 1 To 1 Step -1
+                    If PTint(i).X = PTint(i - 1).X And PTint(i).Y = PTint(i - 1).Y Then PTint.RemoveAt(i - 1) : Iint.RemoveAt(i - 1)
+                Next i
                 If Math.Round(PTint(0).X, 4) = Math.Round(PT(0).X, 4) Then
                     PTint.RemoveAt(0)
                     Iint.RemoveAt(0)
