@@ -63,6 +63,24 @@ Public Class BuildingDamageTests
     End Sub
 
     <Fact>
+    Public Sub TheSummarysHoggingChartIsBurlandsNotASecondBoscardinCordingChart()
+        ' A building whose load-bearing wall hogs (beta -0.002, strain 0.001), both indices assessed:
+        ' the report's summary draws Boscardin-Cording's chart and then Burland's hogging chart.
+        Dim start As New FormHandlersTests()
+        Dim B As New MOD_Buildings.Building With {.Name = "B1", .DamageAnalysisMode = BuildingDamageAnalysisMode_enum.Damage_From3D}
+        Dim W As New MOD_BuildingDamage.BuildingWallSettlementResults With {.LoadBearingType = 1}
+        W.RES.Add(New MOD_BuildingDamage.BuildingWallStageSettlement)
+        W.RES(0).SettleDamage.Beta = -0.002 : W.RES(0).SettleDamage.eH = 0.001
+        B.WallDamageResults.Add(W)
+        With B.WallDamageSummary : .DamageIndexMax = 1 : .DamageIndex_BoscardinCording = 1 : .DamageIndex_Hogging = 1 : End With
+        Dim R = Reports.SubReport.buildingDamageSummary(New List(Of MOD_Buildings.Building) From {B}, "")
+        Dim C = R.Bands(0).Controls.OfType(Of DevExpress.XtraReports.UI.XRPictureBox).Select(Function(x) CType(x.Image, Drawing.Bitmap)).ToList
+        Assert.Equal(2, C.Count)
+        ' Burland's limit lines are not Boscardin-Cording's, so the two pictures differ
+        Assert.True(Enumerable.Range(0, 680 * 440).Any(Function(k) C(0).GetPixel(k Mod 680, k \ 680) <> C(1).GetPixel(k Mod 680, k \ 680)))
+    End Sub
+
+    <Fact>
     Public Sub ALimitTickedAndTypedInTheAlertSetFlagsAReadingPastIt()
         ' The program's standard alert set (20 mm settlement), opened as the alert sets' Edit opens
         ' it; the third category's horizontal limit is ticked and typed as the grid takes a click

@@ -408,7 +408,7 @@ Partial Module Reports
                         'GET THE DRAWING CLIENT TO THE SAME SIZE
                         MyGraphContainer.CVP_HOG.GraphControl.Width = 600
                         MyGraphContainer.CVP_HOG.GraphControl.Height = 400
-                        MyGraphContainer.GenerateBoscardinChart(MyGraphContainer.CVP_HOG, B(i), -1)
+                        MyGraphContainer.GenerateHoggingChart(MyGraphContainer.CVP_HOG, B(i), -1)
 
                         'WRITE THE IMAGE
                         Dim bmp As New Bitmap(680, 440)
