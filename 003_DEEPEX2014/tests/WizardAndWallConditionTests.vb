@@ -31,6 +31,21 @@ Public Class WizardAndWallConditionTests
     End Sub
 
     <Fact>
+    Public Sub TrafficBarrierDefaultsAreInTheProjectsUnits()
+        ' the wizard's barrier height, base and stickup: 10, 8 and 3 ft in US units, 3, 2.2 and 1 m in metric
+        Dim shown As New List(Of String)
+        Dim read = Sub(f As Object) shown.Add(String.Join(" ", {"TXT_BarrierH", "TXT_BarrierBase", "TXT_BarrierStickup"}.Select(Function(n) CStr(FormHandlersTests.M(f, n).Text))))
+        FormHandlersTests.OpenDialog("FRM_Wizard", read, 0)
+        FormHandlersTests.OpenDialog("FRM_UnitsChange",
+            Sub(f)
+                FormHandlersTests.M(f, "RB_Metric").Checked = True
+                FormHandlersTests.M(f, "BTN_Previous").PerformClick()
+            End Sub, MOD_3D_Project.Project3D.GeneralInfo.UnitSystem)
+        FormHandlersTests.OpenDialog("FRM_Wizard", read, 0)
+        Assert.Equal({"10 8 3", "3 2.2 1"}, shown)
+    End Sub
+
+    <Fact>
     Public Sub SecondWallConditionIsSetOnTheSecondWall()
         Dim DS = MOD_3D_Project.Project3D.DesignSections
         DS(0).Staging.Add(DS(0).Staging(0).Clone)

@@ -80,12 +80,12 @@ Partial Public Class FRM_Wizard
         ' panels.
         CBX_MSE_TrafficBarrier.SelectedIndex = 0
 
-        ' SI gets its own defaults; every other unit system falls to Case Else and gets the second
-        ' set.
+        ' English units get their own defaults, in feet; every other unit system falls to Case Else
+        ' and gets the second set, in metres.
         Select Case MyI.UnitSystem
-            Case eUnitSystem.SI
+            Case eUnitSystem.English
                 TXT_BarrierBase.Text = 8
-                TXT_BarrierH.Text = ProblemType_TopDown
+                TXT_BarrierH.Text = 10
                 TXT_BarrierStickup.Text = 3
                 TXT_BarrierT.Text = 2
                 TXT_Barrier_Xclear.Text = 2
