@@ -155,4 +155,15 @@ Public Class SteelBeamCapacityTests
         Assert.InRange(CDbl(Run("MuX_AISC_360_22", a)), 98.914 - 0.001, 98.914 + 0.001)
     End Sub
 
+    <Fact>
+    Public Sub Csa16BoxWebIsClassifiedOnItsDepth()
+        ' box 100 x 400 mm, walls 3.5 mm, Fy 350 MPa: flange 100 / 3.5 = 28.6 is class 3
+        ' (670 / 350^0.5 = 35.8); web 400 / 3.5 = 114 is class 4 (not the flange's class 3)
+        Dim S As New MOD_SteelBeams.SteelBeam With {.Type = 2, .Fy = 350, .bf = 10, .tf = 0.35, .D = 40, .tw = 0.35}
+        Dim a() As Object = {S, 0, 0, New MOD_XmlResults.MyXML_Result, Project(2), 0.0, 0.0, 0.0, New MOD_SteelCodes.Steel_Code, -1.0, -1.0}
+        Assert.Equal(4, CInt(Run("CSA_S16_19_IsCompact", a)))
+        Assert.Equal(3, CInt(a(2)))
+        Assert.Equal(4, CInt(a(1)))
+    End Sub
+
 End Class

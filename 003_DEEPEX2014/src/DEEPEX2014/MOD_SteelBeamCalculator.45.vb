@@ -243,8 +243,8 @@ DoWebClassification:
                 MyCalc.Add_SimpleText(LocalStr)
 
                 ' The web is checked against the flange limits lamda1 to lamda3 computed above.
-                ACur = MyS.bf / MyS.tf
-                MyCalc.Add_TwoParameterFraction(GREEK_Lamda, "f", "b", "f", "t", "f", Round(ACur, 3), " channel flange slenderness ratio")
+                ACur = MyS.D / MyS.tw
+                MyCalc.Add_TwoParameterFraction(GREEK_Lamda, "w", "D", "", "t", "w", Round(ACur, 3), " web slenderness ratio")
                 If ACur <= lamda1 Then
                     WebIsCompact = 1 : LocalStr = GREEK_Lamda & " smaller than " & GREEK_Lamda & "f1 web in compression/bending classified as Class 1"
                 ElseIf ACur > lamda1 And ACur <= lamda2 Then
