@@ -131,4 +131,18 @@ Public Class SteelBeamSectionTests
         Assert.Equal("PM219.1X7.1", SB.Section)
     End Sub
 
+    <Fact>
+    Public Sub Hk2021Class3WeakAxisModulusOfARoundTubeAndABar()
+        ' Fy 275 MPa (eps 1), class 3: a round tube D/t = 200 / 5 = 40 takes Eq. 7.12,
+        ' Syy + 1.45 ((140 / 40)^0.5 - 1)(Zyy - Syy) above Zyy, so Zyy = 130 (not Syy = 100);
+        ' a solid bar takes Syy = 100 (not Eq. 7.12 with no wall, 56.5)
+        Dim MyI As New MODprojectInfo.ProjectInformation
+        MODprojectInfo.ResetProjectInfo(MyI, 2)
+        For Each t As Integer In {1, 10}
+            Dim S As New MOD_SteelBeams.SteelBeam With {.Type = t, .D = 200, .tP = If(t = 1, 5, 0), .Syy = 100, .Zyy = 130}
+            Dim a() As Object = {S, 275.0, 2, New MOD_XmlResults.MyXML_Result, MyI, 3, False, False}
+            Assert.Equal(If(t = 1, 130.0, 100.0), CDbl(Run("HK2021_ZyyEff", a)), 9)
+        Next
+    End Sub
+
 End Class

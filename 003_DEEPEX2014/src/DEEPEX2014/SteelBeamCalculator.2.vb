@@ -20,11 +20,11 @@ Partial Module MOD_SteelBeamCalculator
                 Select Case S.Type
                     Case SteelCrossSections.I_Section 'Chapter 7.3.1
                         HK2021_ZyyEff = HK2021_ZyEff_Isection_Class3(S, Fy, MyI.UnitSystem, MyCalc, MyI, IsInternalElement, IsWelded)
-                    Case SteelCrossSections.Tube_Round 'Chapter 7.3.3.2
+                    Case SteelCrossSections.Round_Bar 'Chapter 7.3.3.2
                         HK2021_ZyyEff = S.Syy
                     Case SteelCrossSections.Tube_Rectangle 'Chapter 7.3.3.1
                         HK2021_ZyyEff = HK2021_ZyEff_RSSsection_Class3(S, Fy, MyI.UnitSystem, MyCalc, MyI)
-                    Case SteelCrossSections.Round_Bar 'Chapter 7.3.3.2
+                    Case SteelCrossSections.Tube_Round 'Chapter 7.3.3.2
                         HK2021_ZyyEff = HK2021_ZyEff_CHSsection_Class3(S, Fy, MyI.UnitSystem, MyCalc, MyI)
                 End Select
             ElseIf SectionClass < 3 Then 'Plastic or compact sections
