@@ -1033,10 +1033,10 @@ DONESTUBTYPE:
             Dim MySCcalc As New SteelBeamCalculator
             Dim XML0 As New MyXML_Result
             Dim BM0 As SteelBeam = MyS.BM
-            MyS.BM.tw = CI.ConnectorBeam.tw
-            MyS.BM.Fy = CI.ConnectorBeam.Fy
+            BM0.tw = CI.ConnectorBeam.tw
+            BM0.Fy = CI.ConnectorBeam.Fy
             BM0.E = P3.Steel(0).E
-            CI.SetPlateBeamProperties(BM0, PlateThickness, MyS.BM.tw)
+            CI.SetPlateBeamProperties(BM0, PlateThickness, BM0.tw)
             GussetPlateCompressiveStrength = MySCcalc.GussetPlatePu_AISC_360_16(BM0, MySB, MySteelCode, MyI, IsASD, XML0)
 
         End Function
