@@ -43,4 +43,22 @@ Public Class SoilReinforcementTests
         Assert.Contains("RF.c = 3 Creep reduction factor", L)
     End Sub
 
+    <Fact>
+    Public Sub SoilCodeQskinTestsFactorReachesTheGeogrid()
+        ' a geogrid (type 9) in a stage under a soil code: skin factor 2, nail factor from tests
+        ' 1.5; with the Qskin tests option the geotech safety factor is 1.5 (it stayed 2)
+        Dim DS As New MOD_DesignSectionClass.DesignSection
+        DS.Staging.Clear()
+        DS.Staging.Add(New MOD_StageHolders.StageHolder)
+        DS.Staging(0).S.Add(New MOD_StageClass.Stage With {.SoilCode_Use = True})
+        DS.SlopeSR = {New MOD_SlopeStabl.SlopeSearch With {.SoilNails_UseQskinTests = True}}
+        Dim Code As New MOD_SoilCodes.General_SoilCode(0)
+        Code.S(0).F_Qskin = 2 : Code.S(0).F_QskinNailsTests = 1.5
+        Dim SP As New MOD_Supports.Support With {.Type = 9, .S = 1, .PultGEO = {0.0}, .PallGEO = {0.0}, .FS_GEO = {0.0}}
+        Dim v As New MOD_SoilReinforcement.SoilReinforcementStageResult
+        v.Resize(1)
+        SP.SetSoilReinfSkinFrictionsAtEachNode(0, DS, Nothing, New List(Of MODsoils.Soil), Code, False, False, New MOD_3D_Project.Project3D_Deep, v, New MOD_XmlResults.MyXML_Result)
+        Assert.Equal(1.5, SP.FS_GEO(0))
+    End Sub
+
 End Class

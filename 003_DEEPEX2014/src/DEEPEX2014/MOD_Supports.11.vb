@@ -40,7 +40,7 @@ Partial Module MOD_Supports
 
             If DS.Staging(MOD_DrawDeepEX2D.nWINDEX).S(MyN).SoilCode_Use = True Then
                 FSNAILS_GEO = tempUserCode.S(0).F_Qskin
-                If DS.SlopeSR(0).SoilNails_UseQskinTests = True Then FSNAILS_GEO = tempUserCode.S(0).F_Qskin
+                If DS.SlopeSR(0).SoilNails_UseQskinTests = True Then FSNAILS_GEO = tempUserCode.S(0).F_QskinNailsTests
 
                 If UseSlopeCodeB = True Then
                     FSNAILS_GEO = SoilCodes(DS.SlopeSR(0).SoilCode_Index).S(DS.SlopeSR(0).SoilCode_Case).F_QskinNails
