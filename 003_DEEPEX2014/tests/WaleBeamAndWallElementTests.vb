@@ -155,4 +155,17 @@ Public Class WaleBeamAndWallElementTests
         Assert.Equal(30000000.0 / 2.4, P.G13, 3)
     End Sub
 
+    <Fact>
+    Public Sub TheWaleResultsTableShowsTheWeakAxisCapacityAsMycap()
+        ' an active stage with capacities Mx 100 and My 40: Mycap shows 40 (not 100), for a steel
+        ' section and for a waler of another section type
+        For Each sectionType As Integer In {0, 1}
+            Dim W As WaleBeam = Beam(1)
+            W.WalerSectionType = sectionType : W.MxULT(0) = 100 : W.MyULT(0) = 40
+            Dim S(,) As String = Nothing
+            W.CreateResultsTable(S, New List(Of MOD_Wales.WaleSection) From {SteelWale()}, New MODprojectInfo.ProjectInformation)
+            Assert.Equal("40", S(12, 1))
+        Next
+    End Sub
+
 End Class

@@ -93,7 +93,7 @@ Partial Module MOD_WaleBeams
                                     S(9, ir) = Math.Round(Me.StressCheck(ii), 3)
                                     S(10, ir) = Math.Round(Me.PULT(ii), MyI.RoundM)
                                     S(11, ir) = Math.Round(Me.MxULT(ii), MyI.RoundM)
-                                    S(12, ir) = Math.Round(Me.MxULT(ii), MyI.RoundM)
+                                    S(12, ir) = Math.Round(Me.MyULT(ii), MyI.RoundM)
                                 Else
                                     S(1, ir) = "N/A"
                                     S(2, ir) = "N/A"
@@ -214,7 +214,7 @@ Partial Module MOD_WaleBeams
                             S(9, ir) = Math.Round(Me.StressCheck(ii), 3)
                             S(10, ir) = Math.Round(Me.PULT(ii), MyI.RoundM)
                             S(11, ir) = Math.Round(Me.MxULT(ii), MyI.RoundM)
-                            S(12, ir) = Math.Round(Me.MxULT(ii), MyI.RoundM)
+                            S(12, ir) = Math.Round(Me.MyULT(ii), MyI.RoundM)
                         Else
                             S(1, ir) = "N/A"
                             S(2, ir) = "N/A"
