@@ -159,4 +159,26 @@ Public Class SupportElementTests
         Assert.Equal({"0", "1"}, ids.ToArray())
     End Sub
 
+    <Fact>
+    Public Sub NegativeMomentOnASlabSupportTakesTheTopCapacities()
+        ' File > New's project, its first slab as a support under a moment of -5 with an envelope
+        ' factor of 1.5: the ultimate moment capacity is the top one and the allowable one is that
+        ' over 1.5 (the ultimate one was the top one over 1.5, the allowable the bottom one)
+        Dim DS = FEM2DAnalysisTests.NewProject("SlabSupport")
+        Dim SP As MOD_Supports.Support = Nothing
+        MOD_Supports.Redim_Support_Nstages(SP, 0, 0)
+        SP.Type = 3 : SP.IsActive(0) = True : SP.M(0) = -5 : SP.FS_ULT(0) = 1
+        Dim CC = MOD_Concrete.ConcreteCodes(DS.ConcCodeIndex)
+        ' the report's first use looks for its strings beside the test runner and says so
+        Dim closer = FormHandlersTests.CloseMessageBoxes()
+        Try
+            Call New MOD_Supports.Support_New().GenerateFiles_SlabSupportOneStage(DS, 0, Project3D.Concrete, Project3D.RebarSteel, CC, "", 0, "", 0, True, 1.5, New MOD_XmlResults.MyXML_Result, Project3D.Slabs, SP)
+        Finally
+            closer.Dispose()
+        End Try
+        Assert.True(SP.MxULTtop(0) < 0)
+        Assert.Equal(SP.MxULTtop(0), SP.MxULT(0))
+        Assert.Equal(SP.MxULTtop(0) / 1.5, SP.MxALL(0), 9)
+    End Sub
+
 End Class

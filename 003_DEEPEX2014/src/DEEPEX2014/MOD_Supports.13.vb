@@ -401,9 +401,9 @@ Partial Module MOD_Supports
             SP.PallSTR(iStage) = P_Crack
             SP.Pall(iStage) = P_Crack
             SP.MxALL(iStage) = ALL_BOT
-            ' For a negative moment the top capacity replaces MxULT. ALL_TOP has already been
-            ' divided by FS_Envelope at this point, and Ycheck below divides by it.
-            If Mi < 0 Then SP.MxULT(iStage) = ALL_TOP
+            ' For a negative moment the top capacities replace MxULT (before the FS_Envelope
+            ' division) and MxALL (after it), and Ycheck below divides by MxULT.
+            If Mi < 0 Then SP.MxULT(iStage) = SP.MxULTtop(iStage) : SP.MxALL(iStage) = ALL_TOP
 
             Try
                 ' Non-negative force is checked against P_Crack, negative force against PHI_REBAR.
