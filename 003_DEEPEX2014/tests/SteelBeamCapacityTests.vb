@@ -157,13 +157,14 @@ Public Class SteelBeamCapacityTests
 
     <Fact>
     Public Sub Csa16BoxWebIsClassifiedOnItsDepth()
-        ' box 100 x 400 mm, walls 3.5 mm, Fy 350 MPa: flange 100 / 3.5 = 28.6 is class 3
-        ' (670 / 350^0.5 = 35.8); web 400 / 3.5 = 114 is class 4 (not the flange's class 3)
-        Dim S As New MOD_SteelBeams.SteelBeam With {.Type = 2, .Fy = 350, .bf = 10, .tf = 0.35, .D = 40, .tw = 0.35}
+        ' box 100 x 400 mm, walls 6 mm, Fy 350 MPa: flange 100 / 6 = 16.7 is class 1
+        ' (420 / 350^0.5 = 22.5); web 400 / 6 = 66.7 is class 2 under the web limits
+        ' (1100 and 1700 / 350^0.5 = 58.8 and 90.9), not the flange's class 1 nor class 4
+        Dim S As New MOD_SteelBeams.SteelBeam With {.Type = 2, .Fy = 350, .bf = 10, .tf = 0.6, .D = 40, .tw = 0.6}
         Dim a() As Object = {S, 0, 0, New MOD_XmlResults.MyXML_Result, Project(2), 0.0, 0.0, 0.0, New MOD_SteelCodes.Steel_Code, -1.0, -1.0}
-        Assert.Equal(4, CInt(Run("CSA_S16_19_IsCompact", a)))
-        Assert.Equal(3, CInt(a(2)))
-        Assert.Equal(4, CInt(a(1)))
+        Assert.Equal(2, CInt(Run("CSA_S16_19_IsCompact", a)))
+        Assert.Equal(1, CInt(a(2)))
+        Assert.Equal(2, CInt(a(1)))
     End Sub
 
 End Class

@@ -242,7 +242,8 @@ DoWebClassification:
                 MyCalc.Add_SimpleText(LocalStr)
                 MyCalc.Add_SimpleText(LocalStr)
 
-                ' The web is checked against the flange limits lamda1 to lamda3 computed above.
+                ' The web D / tw is checked against the Table 2 web limits in flexure, 1100, 1700 and 1900.
+                lamda1 = 1100 / Sqrt(Fyf) : lamda2 = 1700 / Sqrt(Fyf) : lamda3 = 1900 / Sqrt(Fyf)
                 ACur = MyS.D / MyS.tw
                 MyCalc.Add_TwoParameterFraction(GREEK_Lamda, "w", "D", "", "t", "w", Round(ACur, 3), " web slenderness ratio")
                 If ACur <= lamda1 Then
