@@ -72,4 +72,30 @@ Public Class FEModel3DPartsTests
         r.getDzorSplines(dz, 0.0, 1.5)
         Assert.Equal(0.5, dz, 6)
     End Sub
+
+    ''' <summary>A project with strut section 0, steel 0, units 1 and one node at the origin.</summary>
+    Private Shared Function StrutProject() As MOD_3D_Project.Project3D_Deep
+        Dim P3 As New MOD_3D_Project.Project3D_Deep
+        ReDim P3.Steel(0) : ReDim P3.Struts(0)
+        P3.GeneralInfo.ConvDX = 1 : P3.GeneralInfo.ConvFY = 1
+        P3.NODES.Add(New MOD_NodeClass.NODE(False))
+        Return P3
+    End Function
+
+    ''' <summary>The model's strut beams (getComponent would stop on a message box when a tag is missing).</summary>
+    Private Shared Function Struts(ByVal sys As systematicFEMmodel3D) As List(Of FEgenericBeam3D)
+        Return CType(GetType(systematicFEMmodel3D).GetField("struts", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(sys), List(Of FEgenericBeam3D))
+    End Function
+
+    <Fact>
+    Public Sub AStrutOfASupportElementGroupIsAddedToTheModel()
+        ' a support element of strut type from (0, 0, 0) to (0, 0, -5): its beam was built and
+        ' then dropped, so the model had no component of its tag
+        Dim o As New MOD_SupportElement.SupportElement With {.Type = MOD_SupportElement.SElemType.Struts, .Tag = "SE1"}
+        o.EndNode.Z = -5
+        o.StageInput.Add(New MOD_SupportElement.SupportElementStageParameters With {.IsActive = True})
+        Dim sys As New systematicFEMmodel3D(1.0, 0) With {.project = StrutProject()}
+        sys.ImportSupportElementStrutType(o, 0, 0)
+        Assert.Equal({"SE1"}, Struts(sys).Select(Function(b) b.tag).ToArray())
+    End Sub
 End Class

@@ -228,6 +228,7 @@ Partial Public Class systematicFEMmodel3D
             AddBeamFEconnectionToElement(Connector, bmi, project)
         Next
 
+        struts.Add(bmi)
     End Sub
 
     Public Sub AddBeamFEconnectionToElement(ByRef c As MOD_SupportElement.ElementConnector, ByRef bm As FEgenericBeam3D, ByRef P3 As MOD_3D_Project.Project3D_Deep)
