@@ -88,6 +88,27 @@ Public Class FEModel3DPartsTests
     End Function
 
     <Fact>
+    Public Sub AStrutJoinedToAnotherAtItsStartGetsItsOwnStartSpring()
+        ' strut B starts fixed on bracket A and has no end item: its start spring was taken from
+        ' the end, whose missing item dropped it; B now has one spring to A, fixed in rotation
+        Dim keep = MOD_3D_Project.Project3D
+        Try
+            Dim P3 = StrutProject()
+            MOD_3D_Project.Project3D = P3
+            P3.Struts3D.Add(New MOD_Struts3D.Strut3DD With {.Tag = "A", .GENERALTYPE = 5, .IsActive = {True}})
+            P3.Struts3D.Add(New MOD_Struts3D.Strut3DD With {.Tag = "B", .GENERALTYPE = 3, .StartConnectionItemTag = "A",
+                .EndConnectionItemTag = "-1", .StartConnectionFixity = 1, .IsActive = {True}})
+            Dim sys As New systematicFEMmodel3D(1.0, 0) With {.project = P3}
+            sys.ImportStruts()
+            Dim c = Assert.Single(Struts(sys).Single(Function(b) b.tag = "B").beamToBeamConnections)
+            Assert.Equal("A", c.Beam2Tag)
+            Assert.Equal(90000000.0, CDbl(GetType(ConnectionBeamToBeam).GetField("Krx", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(c)))
+        Finally
+            MOD_3D_Project.Project3D = keep
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AStrutOfASupportElementGroupIsAddedToTheModel()
         ' a support element of strut type from (0, 0, 0) to (0, 0, -5): its beam was built and
         ' then dropped, so the model had no component of its tag

@@ -315,7 +315,7 @@ Partial Public Class systematicFEMmodel3D
                 If strutD.getStartTagForFEM() = "-1" Or strutD.getStartTagForFEM() = "" Then
                 Else
                     Dim startConFEM() As Double
-                    Dim checkConnectedCornerCaseStruts = strutD.EndConnectionTypeFEM(startConFEM)
+                    Dim checkConnectedCornerCaseStruts = strutD.StartConnectionTypeFEM(startConFEM)
                     If checkConnectedCornerCaseStruts = 0 Then
                         struts.Last().addBeamToBeamConnectionSprings(strutD.getStartTagForFEM, startConFEM(0), startConFEM(1), startConFEM(2), startConFEM(3), startConFEM(4), startConFEM(5))
                     End If
