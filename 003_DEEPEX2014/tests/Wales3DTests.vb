@@ -86,4 +86,24 @@ Public Class Wales3DTests
         Assert.Equal("60x80", seg.ReturnWaleDescription(WSEC, False, P3))
     End Sub
 
+    <Fact>
+    Public Sub AHydraulicWalerTakesItsAxialStiffnessFromItsOwnSection()
+        ' a hydraulic waler on hydraulic waler 0 (A 10, E 200) has EA 2000; the hydraulic strut
+        ' list, empty here, was read with the waler index
+        Dim keep = MOD_3D_Project.Project3D
+        Try
+            Dim P3 As New MOD_3D_Project.Project3D_Deep
+            ReDim P3.Steel(0)
+            P3.GeneralInfo.ConvFY = 1
+            MOD_3D_Project.Project3D = P3
+            Dim H As New MOD_HydraulicWales.HydraulicWale(0, False)
+            H.MainSection.A = 10 : H.MainSection.E = 200
+            P3.HydraulicWalers.Add(H)
+            Dim seg As New WaleSegment(False, P3) With {.WalerSectionType = 1, .WL_Index = 0}
+            Assert.Equal(2000.0, seg.Return_EA(P3.GeneralInfo, P3), 9)
+        Finally
+            MOD_3D_Project.Project3D = keep
+        End Try
+    End Sub
+
 End Class
