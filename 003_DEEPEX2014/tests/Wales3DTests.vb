@@ -106,4 +106,30 @@ Public Class Wales3DTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub AStandardWaleCrownJoinedAtItsStartPassesItsTrimmedStartBack()
+        ' W0 runs along x from (0, 0) to (10, 0), 1 wide; W1 runs from (5, 0) to (5, 10) with a
+        ' crown joint to W0 at its start, so its start is mitred to (5, -0.5). Asked to pass the
+        ' ends back, the standard wale kept (5, 0)
+        Dim P3 As New MOD_3D_Project.Project3D_Deep
+        P3.GeneralInfo.ConvDX = 1
+        If MOD_Concrete.Rebars Is Nothing Then ReDim MOD_Concrete.Rebars(0)
+        Dim WS As New MOD_Wales.WaleSection
+        WS.BM.D = 1
+        P3.WaleSections.Add(WS)
+        P3.NODES.Add(New MOD_NodeClass.NODE(False))
+        P3.NODES.Add(New MOD_NodeClass.NODE(False) With {.X = 10})
+        Dim W0 As New WaleSegment(False, P3) With {.StartWalerIndex = -1, .EndWalerIndex = -1}
+        W0.StartPT.N1 = 0 : W0.EndPT.N1 = 1
+        P3.WaleSegments.Add(W0)
+        Dim W1 As New WaleSegment(False, P3) With {.StartWalerIndex = 0, .EndWalerIndex = -1, .ConnectionTypeToStartWaler = GType.CROWN}
+        Dim NN1 As New MOD_NodeClass.NODE(False) With {.X = 5}
+        Dim NN2 As New MOD_NodeClass.NODE(False) With {.X = 5, .Y = 10}
+        Dim a1, a2 As Double
+        W1.SetStartEndAngles(P3.WaleSections, NN1, NN2, P3.GeneralInfo, P3.HydraulicWalers, P3, a1, a2, True)
+        Assert.Equal(5.0, NN1.X, 9)
+        Assert.Equal(-0.5, NN1.Y, 9)
+        Assert.Equal(10.0, NN2.Y, 9)
+    End Sub
+
 End Class

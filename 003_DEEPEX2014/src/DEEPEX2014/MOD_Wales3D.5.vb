@@ -622,10 +622,14 @@ Partial Module MOD_Wales3D
                                     End If
                                 End If
 
-                                ' Only the angles are returned for standard wales. NN1 and NN2 are
-                                ' never overwritten on this path.
+                                ' As for inclined wales, NN1 and NN2 are overwritten only on
+                                ' write-back.
                                 THETA_RAD_START = THETA_RAD_START_Off
                                 THETA_RAD_END = THETA_RAD_End_OFF
+                                If OptPassDrawBackToN1N2 Then
+                                    NN1 = NewNON1.Clone(0)
+                                    NN2 = NewNON2.Clone(0)
+                                End If
                                 '========================================
 
                                 '================================================================================================================================================
