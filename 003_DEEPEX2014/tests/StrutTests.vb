@@ -180,4 +180,14 @@ Public Class StrutTests
         Assert.Equal(18.75, Math.Abs(L(3).Myy), 6)
     End Sub
 
+    <Fact>
+    Public Sub AHydraulicStrutComponentClonesAsAStrutComponent()
+        ' the clone was made as a wale component, not as the strut component it copies
+        Dim H As New MOD_Struts3D.HYDstrutComponent With {.Type = 1, .Length = 2, .LengthOut = 0.5, .isReverse = True, .rangeMin = 1, .rangeMax = 3}
+        Dim C = Assert.IsType(Of MOD_Struts3D.HYDstrutComponent)(CObj(H.clone()))
+        Assert.NotSame(H, C)
+        Assert.Equal({1.0, 2, 0.5, 1, 3}, {C.Type, C.Length, C.LengthOut, C.rangeMin, C.rangeMax})
+        Assert.True(C.isReverse)
+    End Sub
+
 End Class

@@ -114,8 +114,8 @@ Partial Module MOD_Struts3D
         Public rangeMin As Double
         Public rangeMax As Double
 
-        Public Function clone() As HYDwaleComponent
-            Dim NX As New HYDwaleComponent
+        Public Function clone() As HYDstrutComponent
+            Dim NX As New HYDstrutComponent
             NX.Type = Me.Type
             NX.Length = Me.Length
             NX.LengthOut = Me.LengthOut
